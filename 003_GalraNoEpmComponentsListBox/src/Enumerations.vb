@@ -1,0 +1,167 @@
+Option Explicit On
+
+Imports System
+''' <summary>
+''' Default is 0, the value an unset field of this type holds.
+''' </summary>
+Public Enum AlignConstants
+    [Default] = 0
+    Left = 1
+    Center = 2
+    Right = 3
+End Enum
+
+''' <summary>
+''' Values above zero are single bits, so styles combine with Or and are tested with And.
+''' </summary>
+Public Enum ColumnStylesEx
+    colStyleNone = 0
+    colStyleMultiline = 4
+    colStyleTooltip = 8
+    colstyleWrap = 16
+    colStyleLocked = 256
+    colStyleKeepPos = 512
+    colstyleMerge = &H400
+    colstyleMergeInto = &H800
+    colStyleRight = &H1000
+    cellNormal = &H2000
+    colStyleLeft = &H4000
+    colStyleCenter = &H8000
+End Enum
+
+''' <summary>
+''' No member has the value 1.
+''' </summary>
+Public Enum HeaderStyles
+    Left = 0
+    Center = 2
+    Right = 3
+End Enum
+
+
+Public Enum ListBoxAreaType
+    constLabel = 0
+    constPlusMinus = 1
+    constTree = 2
+    constButton = 3
+    constItem = 4
+    constText = 5
+    constColumn = 6
+    constRowColumn = 7
+    constRow = 8
+    constCellText = 9
+    constCellGraphic = 10
+    constColumnRes = 11
+End Enum
+
+''' <summary>
+''' Bit values, so buttons held together combine with Or.
+''' </summary>
+Public Enum ListBoxButton
+    constLeftButton = 1
+    constRightButton = 2
+    constMiddleButton = 4
+End Enum
+
+
+Public Enum ListBoxGridStyleConstants
+    gridNone = 0
+    gridBoth = 1
+    gridVert = 2
+End Enum
+
+
+Public Enum ListBoxHeaderAppearance
+    headerNone = 0
+    headerButton = 1
+    headerText = 2
+End Enum
+
+
+Public Enum ListBoxItemStyles
+    itemStyleFixed = 0
+    itemStyleVariable = 1
+End Enum
+
+
+Public Enum ListBoxScrollBarConstants
+    scrollNone = 0
+    scrollHorz = 1
+    scrollVert = 2
+    scrollBoth = 3
+    scrollHorzDis = 4
+    scrollVertDis = 5
+    scrollBothDis = 6
+    scrollVertOnly = 7
+    scrollNoneReally = 8
+End Enum
+
+
+''' <summary>
+''' Bit masks. Shift plus Ctrl is 1 Or 2 = 3.
+''' </summary>
+Public Enum ListBoxShift
+    constShiftMask = 1
+    constCtrlMask = 2
+    constAltMask = 4
+End Enum
+
+
+''' <summary>
+''' Apart from sortEvent and sortEventCell, even values ascend and odd values descend.
+''' </summary>
+Public Enum ListBoxSort
+    sortAscending = 0
+    sortDescending = 1
+    sortAscItemData = 2
+    sortDscItemData = 3
+    sortAscItemDataFloat = 4
+    sortDscItemDataFloat = 5
+    sortEvent = 6
+    sortEventCell = 7
+    sortAscCellItemData = 8
+    sortDscCellItemData = 9
+    sortAscItemDataString = 10
+    sortDscItemDataString = 11
+End Enum
+
+Public Enum ListboxNoFocusStyle
+    noFocusKeepSel = 0
+    noFocusFrame = 1
+    noFocusNothing = 2
+End Enum
+
+Public Enum ListboxSelectStyle
+    selectAll = 0
+    selectText = 1
+    selectCell1 = 2
+    selectCellCurrent = 3
+End Enum
+
+
+Public Enum ListboxTreeLineStyle
+    treeNone = 0
+    treeShown = 1
+    treeDotted = 2
+    treeDotted0 = 3
+End Enum
+
+
+''' <summary>
+''' buttonsAll and buttonAll share the value 2, so either name means the same setting.
+''' </summary>
+Public Enum ListboxButtonStyle
+    buttonsNone = 0
+    buttons1 = 1
+    buttonsAll = 2
+    buttonAll = 2
+End Enum
+
+''' <summary>
+''' No member is 0, so an unset field matches no name.
+''' </summary>
+Public Enum PictureHAlignments
+    Left = 1
+    Center = 2
+    Right = 3
+End Enum

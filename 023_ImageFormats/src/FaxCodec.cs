@@ -1,0 +1,139 @@
+using System.Collections;
+using ImageGear.Core;
+using ImageGear.Formats;
+
+namespace ImageFormats
+{
+  internal partial class FaxCodec : c.RasterFormatBase
+  {
+    public FaxCodec() => this.p();
+
+    public override int GetPageCount(b.ImageStream stream, c.FormatOptions frmtOptions) => 1;
+
+    public override void DecodePixels(
+      ImGearRasterPage page,
+      b.ImageStream stream,
+      c.FormatHeader header)
+    {
+      FaxCodec.FaxHeader faxHeader = (FaxCodec.FaxHeader) header;
+      int igHorzRes = (int) faxHeader.fh.Format == 0 ? 2 : ((int) faxHeader.fh.Format == 2 ? 2 : 1);
+      bool igLowResFirst = igHorzRes == 1 ? false : true;
+      FaxDecoder fax = new FaxDecoder(igLowResFirst, false);
+      if ((int) faxHeader.fh.Format == 2)
+        fax.DecodeG31d(stream, 0, page.DIB, (int) faxHeader.fh.Height, 0, false, false, false);
+      else
+        fax.DecodeG4(stream, 0, page.DIB, (int) faxHeader.fh.Height, 0);
+    }
+
+    public override ImGearRasterPage CreatePage(
+      c.FormatHeader header)
+    {
+      FaxCodec.FaxHeader faxHeader = (FaxCodec.FaxHeader) header;
+      int[] channelDepths = new int[1]{ 1 };
+      ImGearRasterPage page = new ImGearRasterPage((int) faxHeader.fh.Width, (int) faxHeader.fh.Height, new ImGearColorSpace(ImGearColorSpaceIDs.I), channelDepths, false);
+      ImGearResolution igResolution = new ImGearResolution(ImGearResolutionUnits.INCHES);
+      igResolution.XNumerator = igResolution.YNumerator = 0;
+      igResolution.XDenominator = igResolution.YDenominator = 1;
+      page.DIB.ImageResolution = (IImGearResolution) igResolution;
+      page.Metadata.Child = (ImGearMetadataNode) header.a();
+      return page;
+    }
+
+    public override c.FormatHeader DecodeHeader(
+      b.ImageStream stream,
+      int pageNum,
+      bool readMetaData,
+      c.FormatOptions frmtOptions)
+    {
+      stream.a(IGByteOrder.IG_BYTE_ORDER_MOT);
+      FaxCodec.FaxHeader faxHeader = new FaxCodec.FaxHeader();
+      faxHeader.fh.FileID = stream.a();
+      faxHeader.fh.Yorg = stream.a();
+      faxHeader.fh.Xorg = stream.a();
+      faxHeader.fh.Height = stream.a();
+      faxHeader.fh.Width = stream.a();
+      faxHeader.fh.BitsPerPixel = stream.a();
+      faxHeader.fh.Comp = stream.ReadByte();
+      faxHeader.fh.Format = stream.ReadByte();
+      faxHeader.fh.CompVers = stream.a();
+      faxHeader.fh.Yaxis = stream.a();
+      faxHeader.fh.Xaxis = stream.a();
+      faxHeader.fh.BlockType = stream.a();
+      faxHeader.fh.DispMethod = stream.a();
+      faxHeader.fh.XSep = stream.a();
+      faxHeader.fh.YSep = stream.a();
+      faxHeader.fh.BlockLen = stream.b9();
+      faxHeader.fh.String = stream.c(480);
+      faxHeader.a(new ImGearRGBQuad[2]);
+      faxHeader.a()[0].Blue = faxHeader.a()[0].Green = faxHeader.a()[0].Red = (byte) 0;
+      faxHeader.a()[1].Blue = faxHeader.a()[1].Green = faxHeader.a()[1].Red = byte.MaxValue;
+      faxHeader.a()[0].Reserved = faxHeader.a()[1].Reserved = (byte) 0;
+      if (readMetaData)
+      {
+        faxHeader.a(new ImGearMetadataTree(ImGearMetadataFormats.FMT_ZSIG, 33));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1104, (object) faxHeader.fh.BitsPerPixel, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1114, (object) faxHeader.fh.BlockLen, (object) ImGearNativeDataTypes.UNSIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1106, (object) faxHeader.fh.Format, (object) ImGearNativeDataTypes.UNSIGNED_SHORT, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1105, (object) faxHeader.fh.Comp, (object) ImGearNativeDataTypes.UNSIGNED_SHORT, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1107, (object) faxHeader.fh.CompVers, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1111, (object) faxHeader.fh.DispMethod, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1110, (object) faxHeader.fh.BlockType, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1115, (object) global::b.AsciiConverter.a(faxHeader.fh.String.Length, faxHeader.fh.String, 0), (object) ImGearNativeDataTypes.BINARY, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1109, (object) faxHeader.fh.Xaxis, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1108, (object) faxHeader.fh.Yaxis, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1101, (object) faxHeader.fh.Xorg, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1100, (object) faxHeader.fh.Yorg, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1113, (object) faxHeader.fh.YSep, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1112, (object) faxHeader.fh.XSep, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+      }
+      return (c.FormatHeader) faxHeader;
+    }
+
+    public override c.SavingParams PrepareSavingParams(
+      ImGearRasterPage page,
+      c.FormatOptions frmtOptions,
+      ImGearCompressions compression,
+      ImGearSaveOptions saveOptions,
+      bool allocateBuffers)
+    {
+      ArrayList additionalConversionRules = new ArrayList();
+      additionalConversionRules.Add((object) new c.ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB, 1, 0, (object) null));
+      c.SavingParams savingParams = global::c.SavingParamsBuilder.a((ImGearPage) page, additionalConversionRules, saveOptions, allocateBuffers);
+      return savingParams;
+    }
+
+    public override bool CanBeDetected(b.ImageStream stream)
+    {
+      if (!stream.CheckLength(2L))
+        return false;
+      byte[] signature = stream.c(2);
+      return (int) signature[0] == 220 && (int) signature[1] == 220;
+    }
+
+    public override c.FormatOptions GetOptions()
+    {
+      FaxCodec.FaxOptions options = new FaxCodec.FaxOptions();
+      return (c.FormatOptions) options;
+    }
+
+    public override void WritePage(
+      ImGearRasterPage page,
+      b.ImageStream stream,
+      int pageNum,
+      ImGearCompressions compression,
+      ImGearSavingModes saveMode,
+      ImGearSaveOptions saveOptions,
+      c.FormatOptions frmtOptions)
+    {
+    }
+
+    public partial class FaxHeader : c.FormatHeader
+    {
+      public override ImGearCompressions CommonCompression => (int) this.fh.Format == 2 ? ImGearCompressions.GROUP_31DFAX : ImGearCompressions.GROUP_4FAX;
+    }
+
+    public class FaxOptions : c.FormatOptions
+    {
+    }
+  }
+}

@@ -1,0 +1,173 @@
+using System;
+using System.IO;
+using System.Collections;
+
+using ImageGear.Core;
+using b;
+using c;
+using ImageGear.Formats;
+
+namespace ImageFormats
+{
+	internal partial class FaxFormat : RasterFormatBase
+	{
+		public FaxFormat()
+		{
+			p();
+		}
+
+		public override int GetPageCount(ImageStream stream, __n5feceb66ffc86f38d952786c frmtOptions)
+		{
+			return 1;
+		}
+
+		public override void DecodePixels(ImGearRasterPage page, ImageStream stream, __n4e07408562bedb8b60ce05c1 header)
+		{
+			FaxHeader File = (FaxHeader)header;
+			ImGearDIB Dib = page.DIB;
+			int tmp;
+			if (File.fh.SwapBits == 1)
+				tmp = 2;
+			else
+				tmp = 1;
+			bool BitReverse = (tmp == 1) ? false : true;
+			if (File.fh.Invert == 0)
+				tmp = 0;
+			else
+				tmp = 1;
+			bool BitInvert = (tmp == 1) ? false : true;
+			FaxDecoder g4d = new FaxDecoder(BitReverse, BitInvert);
+			switch (File.fh.Format)
+			{
+				case 1: 
+					g4d.DecodeG31d(stream
+						, 0
+						, Dib
+						, File.fh.Height
+						, 0
+						, false
+						, false
+						, false);
+					break;
+				case 2:
+					break;
+				case 3: 
+					g4d.DecodeG4(stream
+						, 0
+						, Dib
+						, File.fh.Height
+						, 0
+						);
+					break;
+				default:
+					break;
+			}
+		}
+
+		public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ImageStream stream, int pageNum, bool readMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+		{
+			stream.a(IGByteOrder.LittleEndian);
+			FaxHeader hdr = new FaxHeader();
+			hdr.fh.Id = stream.b9();
+			hdr.fh.FileType = stream.a();
+			hdr.fh.Format = stream.ReadByte();
+			hdr.fh.Unused = stream.ReadByte();
+			hdr.fh.Height = stream.b9();
+			hdr.fh.Width = stream.b9();
+			hdr.fh.Res = stream.a();
+			hdr.fh.SwapBits = stream.ReadByte();
+			hdr.fh.SwapByte = stream.ReadByte();
+			hdr.fh.Invert = stream.ReadByte();
+			hdr.fh.Unused2 = stream.ReadByte();
+			hdr.fh.Width *= 8;
+			hdr.a(new ImGearRGBQuad[2]);
+			hdr.a()[0].Red = hdr.a()[0].Green 
+				= hdr.a()[0].Blue = 0;
+			hdr.a()[1].Red = hdr.a()[1].Green 
+				= hdr.a()[1].Blue = 255;
+			hdr.a()[0].Reserved = hdr.a()[1].Reserved = 0; //setting unused Reserved field
+			if (readMetaData)
+			{
+				hdr.a(new ImGearMetadataTree( ImGearMetadataFormats.BW, (int)ImGearMetadataFormats.BW));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_MGLSIG_TAG_ID, (object)hdr.fh.FileType, ImGearNativeDataTypes.Byte, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_FORMAT_TAG_ID, (object)hdr.fh.Format, ImGearNativeDataTypes.SByte, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_HEIGHT_TAG_ID, (object)hdr.fh.Height, ImGearNativeDataTypes.SShort, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_WIDTH_TAG_ID, (object)hdr.fh.Width, ImGearNativeDataTypes.SShort, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_RES_TAG_ID, (object)hdr.fh.Res, ImGearNativeDataTypes.Byte, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBIT_TAG_ID, (object)hdr.fh.SwapBits, ImGearNativeDataTypes.SByte, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBYTE_TAG_ID, (object)hdr.fh.SwapByte, ImGearNativeDataTypes.SByte, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_INVERT_TAG_ID, (object)hdr.fh.Invert, ImGearNativeDataTypes.SByte, false));
+			}
+			return hdr;
+		}
+
+		public override SavingParams PrepareSavingParams(ImGearRasterPage page, __n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		{
+			ArrayList colorSpaces = new ArrayList();
+			colorSpaces.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BW, 1, 0, null));
+			SavingParams pp = SavingParamsBuilder.a(page, colorSpaces, saveOptions, allocateBuffers);
+			return pp;
+		}
+
+		public override bool CanBeDetected(ImageStream stream)
+		{
+			if (!stream.CheckLength(4))
+				return false;
+			byte[] tmp = stream.c(4);
+			if (tmp[0] == 39 && tmp[1] == 67 && tmp[2] == 49 && tmp[3] == 0)
+				return true;
+			return false;
+		}
+
+		public override __n5feceb66ffc86f38d952786c GetOptions()
+		{
+			FaxOptions o = new FaxOptions();
+			return o;
+		}
+
+		public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 header)
+		{
+			FaxHeader Hdr = (FaxHeader)header;
+			int[] tmp = new int[1];
+			tmp[0] = 1;
+			ImGearRasterPage page = new ImGearRasterPage(Hdr.fh.Width, Hdr.fh.Height, new ImGearColorSpace(ImGearColorSpaceIDs.MONO), tmp, false);
+			ImGearResolution Res = new ImGearResolution(ImGearResolutionUnits.Inch);
+			Res.XNumerator = Res.YNumerator = Hdr.fh.Res;
+			Res.XDenominator = Res.YDenominator = 1;
+			page.DIB.ImageResolution = Res;
+			page.Metadata.Child = Hdr.a();
+			return page;
+		}
+
+		public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, __n5feceb66ffc86f38d952786c frmtOptions)
+		{
+		}
+
+		public partial class FaxHeader : __n4e07408562bedb8b60ce05c1
+		{
+			public FaxHeader()
+				: base()
+			{
+			}
+
+			public override ImGearCompressions CommonCompression
+			{
+				get
+				{
+					if (fh.Format == 1)
+						return ImGearCompressions.G31D;
+					else
+						return ImGearCompressions.G4;
+				}
+			}
+		}
+		
+		public class FaxOptions : __n5feceb66ffc86f38d952786c
+		{
+			public FaxOptions()
+				: base()
+			{
+			}
+		}
+	}
+}

@@ -1,0 +1,363 @@
+using b;
+using c;
+using ImageGear.Core;
+using ImageGear.Formats;
+
+namespace ImageFormats
+{
+    internal partial class ModcaRasterFormat : RasterFormatBase
+    {
+        public partial class ModcaPageHeader : __n4e07408562bedb8b60ce05c1
+        {
+            public ModcaPageHeader()
+            {
+                this.fh.BitOrder = 0;
+            }
+
+            public override ImGearCompressions CommonCompression => this.IOCAHeader.CommonCompression;
+        }
+
+        public class ModcaDocumentHeader : __nef2d127de37b942baad06145
+        {
+            public void Read(ImageStream stream)
+            {
+                System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
+                stream.Seek(0L, IGSeekOrigin.Begin);
+                stream.a(IGByteOrder.BigEndian);
+                ModcaPageHeader pageHeader = new ModcaPageHeader();
+                MODCAMarkers marker;
+                ushort segmentLength;
+                try
+                {
+                    while (true)
+                    {
+                        segmentLength = (ushort)stream.a();
+                        marker = (MODCAMarkers)stream.b9();
+                        stream.a();
+                        if (segmentLength < 8)
+                        {
+                            break;
+                        }
+                        if (marker == MODCAMarkers.BEGIN_IMAGE_BIM)
+                        {
+                            arrayList.Add((int)stream.Position);
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                        }
+                        else
+                        {
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                        }
+                    }
+                }
+                catch (System.IO.EndOfStreamException)
+                {
+                }
+                this.a = new int[arrayList.Count];
+                for (int i = 0; i < arrayList.Count; i++)
+                {
+                    this.a[i] = (int)arrayList[i];
+                }
+                stream.Seek(0L, IGSeekOrigin.Begin);
+            }
+
+            public void GetMetadata()
+            {
+                base.a(new ImGearMetadataTree(ImGearMetadataFormats.MODCAIOCA, 6));
+            }
+        }
+
+        public class ModcaFormatOptions : __n5feceb66ffc86f38d952786c
+        {
+        }
+
+        public ModcaRasterFormat()
+        {
+            this.p();
+        }
+
+        public override int GetPageCount(ImageStream stream, __n5feceb66ffc86f38d952786c frmtOptions)
+        {
+            int pageCount = 0;
+            stream.a(IGByteOrder.BigEndian);
+            ModcaPageHeader header = new ModcaPageHeader();
+            try
+            {
+                while (true)
+                {
+                    ushort segmentLength = (ushort)stream.a();
+                    MODCAMarkers marker = (MODCAMarkers)stream.b9();
+                    stream.a();
+                    if (segmentLength < 8)
+                    {
+                        break;
+                    }
+                    switch (marker)
+                    {
+                        case MODCAMarkers.BEGIN_IMAGE_BIM:
+                            pageCount++;
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                            break;
+                        default:
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                            break;
+                    }
+                }
+            }
+            catch (System.Exception)
+            {
+            }
+            return pageCount;
+        }
+
+        public override void DecodePixels(ImGearRasterPage page, ImageStream stream, __n4e07408562bedb8b60ce05c1 header)
+        {
+            ModcaPageHeader obj = (ModcaPageHeader)header;
+            _ = ((ImGearPage)page).DIB;
+            switch (obj.IOCAHeader.fh.CompressionType)
+            {
+                case 128:
+                {
+                    FaxDecoder decoder = new FaxDecoder(obj.fh.BitOrder == 1, false);
+                    stream.Seek(-4L, IGSeekOrigin.Current);
+                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
+                    decoder.DecodeG31d(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0, false, false, false);
+                    break;
+                }
+                case 129:
+                {
+                    FaxDecoder decoder = new FaxDecoder(obj.fh.BitOrder == 1, false);
+                    stream.Seek(-4L, IGSeekOrigin.Current);
+                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
+                    decoder.DecodeG32d(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0);
+                    break;
+                }
+                case 130:
+                {
+                    bool flag = ((obj.IOCAHeader.fh.FillOrder != 1) ? true : false);
+                    FaxDecoder decoder = new FaxDecoder(flag, false);
+                    stream.Seek(-4L, IGSeekOrigin.Current);
+                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
+                    decoder.DecodeG4(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0);
+                    break;
+                }
+                case 131:
+                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "JPEG compression is not supported for IOCA and MO:DCA files.");
+                    break;
+                case 1:
+                {
+                    FaxDecoder decoder = new FaxDecoder(obj.fh.BitOrder == 1, false);
+                    stream.Seek(-4L, IGSeekOrigin.Current);
+                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
+                    decoder.DecodeG4MMR(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0);
+                    break;
+                }
+                case 3:
+                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "This compression is not supported for IOCA and MO:DCA files.");
+                    break;
+                case 6:
+                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "Run Length compression is not supported for IOCA and MO:DCA files.");
+                    break;
+                case 8:
+                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "ABIC (bilevel Q-coder) compression is not supported for IOCA and MO:DCA files.");
+                    break;
+                case 10:
+                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "ABIC Grey compression is not supported for IOCA and MO:DCA files.");
+                    break;
+                case 11:
+                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "Color Compression for OS/2 is not supported for IOCA and MO:DCA files.");
+                    break;
+                default:
+                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "ABIC compression is  not supported for IOCA and MO:DCA files.");
+                    break;
+            }
+        }
+
+        internal bool IsModcaFile(ImageStream stream)
+        {
+            stream.Seek(0L, IGSeekOrigin.Begin);
+            stream.a(IGByteOrder.BigEndian);
+            ModcaPageHeader header = new ModcaPageHeader();
+            try
+            {
+                while (true)
+                {
+                    ushort segmentLength = (ushort)stream.a();
+                    MODCAMarkers marker = (MODCAMarkers)stream.b9();
+                    stream.a();
+                    if (segmentLength < 8)
+                    {
+                        return false;
+                    }
+                    switch (marker)
+                    {
+                        case MODCAMarkers.BEGIN_IMAGE_BIM:
+                        case MODCAMarkers.IMAGE_PICTURE_DATA_IPD:
+                            return true;
+                        default:
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                            break;
+                    }
+                }
+            }
+            catch (System.Exception)
+            {
+            }
+            return false;
+        }
+
+        public override __nef2d127de37b942baad06145 DecodeDocumentHeader(ImageStream stream, bool readMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+        {
+            ModcaDocumentHeader documentHeader = new ModcaDocumentHeader();
+            documentHeader.Read(stream);
+            documentHeader.GetMetadata();
+            return documentHeader;
+        }
+
+        private ImGearResolutionUnits ToResolutionUnits(byte unitBase)
+        {
+            byte b = unitBase;
+            if (b != 0)
+            {
+                if (b != 1)
+                {
+                    return default(ImGearResolutionUnits);
+                }
+                return ImGearResolutionUnits.Meters;
+            }
+            return ImGearResolutionUnits.Inches;
+        }
+
+        public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ImageStream stream, int pageNum, bool readMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+        {
+            int pageIndex = -1;
+            stream.a(IGByteOrder.BigEndian);
+            ModcaPageHeader header = new ModcaPageHeader();
+            stream.Seek(0L, IGSeekOrigin.Begin);
+            bool searching = true;
+            while (true)
+            {
+                ushort segmentLength = (ushort)stream.a();
+                MODCAMarkers marker = (MODCAMarkers)stream.b9();
+                stream.a();
+                if (segmentLength < 8)
+                {
+                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "Invalid segment length in MO:DCA file.");
+                }
+                switch (marker)
+                {
+                    case MODCAMarkers.BEGIN_IMAGE_BIM:
+                        pageIndex++;
+                        stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                        break;
+                    case MODCAMarkers.IMAGE_PICTURE_DATA_IPD:
+                        if (pageNum == 0)
+                        {
+                            header.fh.FirstMODCASegmentSize = (ushort)(segmentLength - 8);
+                        }
+                        if (pageNum == 0 || pageNum == pageIndex)
+                        {
+                            header.fh.FirstMODCASegmentSize = (ushort)(segmentLength - 8);
+                            searching = false;
+                        }
+                        else if (pageIndex < pageNum)
+                        {
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                        }
+                        break;
+                    case MODCAMarkers.IMAGE_DATA_DESCRIPTOR_IDD:
+                        if (segmentLength < 17)
+                        {
+                            ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "Invalid segment length in MO:DCA file.");
+                        }
+                        header.fh.SizeUnits = stream.ReadByte();
+                        header.fh.XRes = stream.a();
+                        header.fh.YRes = stream.a();
+                        header.fh.Width = stream.a();
+                        header.fh.Height = stream.a();
+                        header.fh.Res.XNumerator = (int)header.fh.XRes;
+                        header.fh.Res.XDenominator = 1;
+                        header.fh.Res.YNumerator = (int)header.fh.YRes;
+                        header.fh.Res.YDenominator = 1;
+                        header.fh.Res.Units = this.ToResolutionUnits(header.fh.SizeUnits);
+                        stream.Seek(segmentLength - 17, IGSeekOrigin.Current);
+                        break;
+                    default:
+                        stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                        break;
+                }
+                if (!searching)
+                {
+                    break;
+                }
+            }
+            long position = stream.Position;
+            header.IOCAHeader = IocaCodec.ParseHeader(stream);
+            header.fh.Width = header.IOCAHeader.fh.Width;
+            header.fh.Height = header.IOCAHeader.fh.Height;
+            long position2 = stream.Position;
+            if ((long)header.fh.FirstMODCASegmentSize - (position2 - position) > 0)
+            {
+                header.fh.FirstMODCASegmentSize = (ushort)((long)header.fh.FirstMODCASegmentSize - (position2 - position));
+            }
+            else
+            {
+                header.fh.FirstMODCASegmentSize = header.IOCAHeader.fh.FirstIOCASegmentSize;
+            }
+            header.a(new ImGearRGBQuad[2]);
+            header.a()[0].Red = (header.a()[0].Green = (header.a()[0].Blue = 0));
+            header.a()[1].Red = (header.a()[1].Green = (header.a()[1].Blue = 255));
+            header.a()[0].Reserved = (header.a()[1].Reserved = 0);
+            if (readMetaData)
+            {
+                header.a(new ImGearMetadataTree(ImGearMetadataFormats.MODCAIOCA, 6));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1001, header.IOCAHeader.fh.Width, ImGearNativeDataTypes.SInt32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1002, header.IOCAHeader.fh.Height, ImGearNativeDataTypes.SInt32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1003, header.IOCAHeader.fh.IdeSize, ImGearNativeDataTypes.SInt32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1004, header.fh.XRes, ImGearNativeDataTypes.SInt32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1005, header.fh.YRes, ImGearNativeDataTypes.SInt32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1006, header.IOCAHeader.fh.BitOrder, ImGearNativeDataTypes.UInt16, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1007, header.fh.SizeUnits, ImGearNativeDataTypes.UInt16, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1008, header.IOCAHeader.fh.CompressionType, ImGearNativeDataTypes.UInt16, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1009, header.IOCAHeader.fh.FillOrder, ImGearNativeDataTypes.SInt32, false));
+            }
+            return header;
+        }
+
+        public override SavingParams PrepareSavingParams(ImGearRasterPage page, __n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+        {
+            System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
+            arrayList.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.Monochrome, 1, 0, null));
+            SavingParams result = SavingParamsBuilder.a(page, arrayList, saveOptions, allocateBuffers);
+            return result;
+        }
+
+        public override bool CanBeDetected(ImageStream stream)
+        {
+            if (!stream.CheckLength(5L))
+            {
+                return false;
+            }
+            byte[] bytes = stream.c(5);
+            if (((bytes[2] == 211 && bytes[3] == 166 && bytes[4] == 251) || (bytes[2] == 211 && bytes[3] == 168 && bytes[4] == 168) || (bytes[2] == 211 && bytes[3] == 168 && bytes[4] == 223)) && this.IsModcaFile(stream))
+            {
+                return true;
+            }
+            return false;
+        }
+
+        public override __n5feceb66ffc86f38d952786c GetOptions()
+        {
+            ModcaFormatOptions options = new ModcaFormatOptions();
+            return options;
+        }
+
+        public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 header)
+        {
+            ModcaPageHeader obj = (ModcaPageHeader)header;
+            ImGearRasterPage imGearRasterPage = new ImGearRasterPage((int)obj.fh.Width, (int)obj.fh.Height, new ImGearColorSpace(ImGearColorSpaceIDs.I), new int[1] { 1 }, false);
+            ((ImGearPage)imGearRasterPage).DIB.ImageResolution = obj.fh.Res;
+            ((ImGearPage)imGearRasterPage).Metadata.Child = header.a();
+            return imGearRasterPage;
+        }
+    }
+}

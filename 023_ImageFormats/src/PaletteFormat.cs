@@ -1,0 +1,275 @@
+using System;
+using System.IO;
+
+using ImageGear.Core;
+using b;
+using c;
+using ImageGear.Formats;
+
+namespace ImageFormats
+{
+	internal partial class PaletteFormat : RasterFormatBase
+	{
+		public override SavingParams PrepareSavingParams(ImGearRasterPage page, __n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		{
+			//Intentionally return a null here to invoke
+			//the code in WritePage.
+			return null;
+		}
+
+		public PaletteFormat()
+		{
+			p();
+			InitializeFormat();
+		}
+
+		public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 formatHeader)
+		{
+			PaletteHeader srcFmtHeader = (PaletteHeader)formatHeader;
+			int[] dummy = new int[1];
+			ImGearRasterPage page = null;
+			dummy[0] = srcFmtHeader.c;
+			if (srcFmtHeader.i == 1)
+			{
+				page = new ImGearRasterPage((int)srcFmtHeader.g, (int)srcFmtHeader.h, new ImGearColorSpace(ImGearColorSpaceIDs.MONO), dummy, false);
+			}
+			else
+			{
+				page = new ImGearRasterPage((int)srcFmtHeader.g, (int)srcFmtHeader.h, new ImGearColorSpace(ImGearColorSpaceIDs.BW), dummy, false);
+			}
+			ImGearResolution resolution = new ImGearResolution();
+			resolution.Units  = ImGearResolutionUnits.AspectRatio;
+			resolution.XNumerator = resolution.YNumerator = 0;
+			resolution.XDenominator = resolution.YDenominator = 1;
+			page.DIB.ImageResolution = resolution;
+			page.Metadata.Child = srcFmtHeader.a();
+
+			return page;
+		}
+
+		public override bool CanBeDetected(ImageStream stream)
+		{
+			bool success = false;
+			byte[] buffer = new byte[4];
+			buffer = stream.c(buffer.Length);
+
+			if (buffer[0] == 0 && buffer[1] == 1 && buffer[2] == 0)
+			{
+				if (buffer[3] == 9 || buffer[3] == 8)
+				{
+					success = true;
+				}
+			}
+			return success;
+		}
+
+		public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ImageStream stream, int PageNum, bool ReadMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+		{
+			stream.a(IGByteOrder.Intel);
+			PaletteHeader UniHdr = new PaletteHeader();
+			UniHdr.ReadHeaderFields(stream);
+			int color;
+			if (ReadMetaData)
+			{
+				UniHdr.a(new ImGearMetadataTree(ImGearMetadataFormats.MTI, (int)ImGearMetadataFormats.MTI));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.ILEVEL_TAG_ID, UniHdr.nu, ImGearNativeDataTypes.UInt32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.FORMAT_TAG_ID, UniHdr.b, ImGearNativeDataTypes.UInt32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.NUMBITS_TAG_ID, UniHdr.c, ImGearNativeDataTypes.UInt32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.NCOLORS_TAG_ID, UniHdr.d, ImGearNativeDataTypes.UInt32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.COLS_TAG_ID, UniHdr.g, ImGearNativeDataTypes.UInt32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.ROWS_TAG_ID, UniHdr.h, ImGearNativeDataTypes.UInt32, true));
+			}
+			color = ColorTableFactory.n(UniHdr.c);
+			UniHdr.a(new ImGearRGBQuad[color]);
+
+			switch (UniHdr.c)
+			{
+				case 1:
+					UniHdr.nv = new PixelDecodeHandler(this.DecodeBilevel);
+
+					for (int i = 0; i < 2; i++)
+					{
+						UniHdr.a()[i].Red = (byte)((1 - i)*255);
+						UniHdr.a()[i].Green = (byte)((1 - i)*255);
+						UniHdr.a()[i].Blue = (byte)((1 - i)*255);
+					}
+					break;
+
+				case 4:
+					UniHdr.nv = new PixelDecodeHandler(this.DecodeFourBit);
+
+					UniHdr.a()[ 0 ].Red   = 255 ; UniHdr.a()[ 1 ].Red   = 255 ; UniHdr.a()[ 2 ].Red   = 0   ; UniHdr.a()[ 3 ].Red   = 0   ;
+					UniHdr.a()[ 0 ].Green = 255 ; UniHdr.a()[ 1 ].Green = 0   ; UniHdr.a()[ 2 ].Green = 255 ; UniHdr.a()[ 3 ].Green = 0   ;
+					UniHdr.a()[ 0 ].Blue  = 255 ; UniHdr.a()[ 1 ].Blue  = 0   ; UniHdr.a()[ 2 ].Blue  = 0   ; UniHdr.a()[ 3 ].Blue  = 0   ;
+					UniHdr.a()[ 4 ].Red   = 0   ; UniHdr.a()[ 5 ].Red   = 255 ; UniHdr.a()[ 6 ].Red   = 0   ; UniHdr.a()[ 7 ].Red   = 218 ;
+					UniHdr.a()[ 4 ].Green = 0   ; UniHdr.a()[ 5 ].Green = 0   ; UniHdr.a()[ 6 ].Green = 255 ; UniHdr.a()[ 7 ].Green = 218 ;
+					UniHdr.a()[ 4 ].Blue  = 255 ; UniHdr.a()[ 5 ].Blue  = 255 ; UniHdr.a()[ 6 ].Blue  = 255 ; UniHdr.a()[ 7 ].Blue  = 218 ;
+					UniHdr.a()[ 8 ].Red   = 109 ; UniHdr.a()[ 9 ].Red   = 182 ; UniHdr.a()[ 10 ].Red  = 0   ; UniHdr.a()[ 11 ].Red  = 182 ;
+					UniHdr.a()[ 8 ].Green = 109 ; UniHdr.a()[ 9 ].Green = 0   ; UniHdr.a()[ 10 ].Green = 182 ; UniHdr.a()[ 11 ].Green = 182 ;
+					UniHdr.a()[ 8 ].Blue  = 109 ; UniHdr.a()[ 9 ].Blue  = 0   ; UniHdr.a()[ 10 ].Blue  = 0   ; UniHdr.a()[ 11 ].Blue  = 0   ;
+					UniHdr.a()[ 12 ].Red  = 0   ; UniHdr.a()[ 13 ].Red  = 182 ; UniHdr.a()[ 14 ].Red  = 0   ; UniHdr.a()[ 15 ].Red  = 0   ;
+					UniHdr.a()[ 12 ].Green= 0   ; UniHdr.a()[ 13 ].Green= 0   ; UniHdr.a()[ 14 ].Green= 182 ; UniHdr.a()[ 15 ].Green= 0   ;
+					UniHdr.a()[ 12 ].Blue = 182 ; UniHdr.a()[ 13 ].Blue = 182 ; UniHdr.a()[ 14 ].Blue = 182 ; UniHdr.a()[ 15 ].Blue = 0   ;
+					break;
+
+				case 8:
+					UniHdr.nv = new PixelDecodeHandler(this.DecodeEightBit);
+
+					for(int i=0;i<256;i++)
+					{
+						UniHdr.a()[i].Red   = (byte)(255-i); //(x - 255) * -1
+						UniHdr.a()[i].Green = (byte)(255-i); //(x - 255) * -1
+						UniHdr.a()[i].Blue  = (byte)(255-i); //(x - 255) * -1
+					}
+					break;
+				default:
+					ImGearException.ThrowError(ImGearErrorCodes.InvalidMetadata, "The image has incorrect NumberOfPlanes.");
+					break;
+			}
+			return UniHdr;
+		}
+
+		public override __n5feceb66ffc86f38d952786c GetOptions()
+		{
+			return null;
+		}
+
+		public override int GetPageCount(ImageStream Stream, __n5feceb66ffc86f38d952786c FrmtOptions)
+		{
+			return 1;
+		}
+
+		public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, __n5feceb66ffc86f38d952786c frmtOptions)
+		{
+			using (SavingParams par=base.a(page, frmtOptions, compression, saveOptions))
+			{
+				if (par == null)
+				{
+					ImGearException.ThrowError(ImGearErrorCodes.InconsistentImageAndCompression, "The image is incompatible with the output format and/or compression.", 
+												(int)ErrorParameterIDs.CompressionId, (int)compression);
+				}
+			}
+		}
+
+		private void InitializeFormat()
+		{
+		} //end of function
+
+		private static int AlignedRowBytes(int A, int B)
+		{
+			return ((A * B + 31) & ~31) >> 3;
+		}
+
+		private void DecodeBilevel ( ImGearRasterPage Page, ImageStream Stream, PaletteHeader Header )
+		{
+			BilevelDib Dib = (BilevelDib)Page.DIB;
+			// Figure out the row length of input data.
+			int InputRowLen = (Header.g + 7) >> 3;
+			GemUncompressedDecoder Reader = new GemUncompressedDecoder(Page.DIB.BitDepth, InputRowLen, (int)Header.d);
+			byte[] InputRow  = new byte[InputRowLen]; // tempbuffer
+			for ( int y = 0; y < Page.DIB.Height; ++y )		
+			{
+				Reader.ReadAndDecodeRow ( Stream, InputRow, 0, Page.DIB.Width );
+				for ( int bx=0; bx < Reader.planeCount; ++bx )	
+				{
+					int[] dBits = BitLineConverter.b(Dib.Width);
+					BitLineConverter.a ( InputRow, 0, dBits, Dib.Width );
+					Dib.a[y] = BitLineConverter.b(dBits);
+				}
+			}
+		}
+
+		private void DecodeFourBit ( ImGearRasterPage Page, ImageStream Stream, PaletteHeader Header )
+		{
+			// Figure out the row length of input data.
+			int InputRowLen = (Header.g + 7) >> 3;
+			// Figure out the row length of source DIB.
+			int DIBRowLen = AlignedRowBytes(Page.DIB.Width, (int)1 << 2);
+			// Create a decoding class to put source data together.
+			GemMonoPlaneDecoder Reader = new GemMonoPlaneDecoder(Page.DIB.BitDepth, InputRowLen, Header.d, DIBRowLen);
+			ImGearArrayRef pRaster;
+			RasterDib Dib = (RasterDib)Page.DIB;
+			byte[] InputRow = new byte[Page.DIB.Width];
+			for ( int y = 0; y < Page.DIB.Height; ++y )
+			{
+				pRaster = Dib.GetRaster ( y );
+				byte[] DestDIB = (byte[])(pRaster.Content);
+				Reader.ReadAndDecodeRow( Stream, InputRow, 0, Page.DIB.Width);
+				Reader.planeCount = 1 ;
+				BitLineConverter.g ( InputRow, 0, (byte[])(pRaster.Content), pRaster.Offset, Dib.Width );
+			}
+		}
+
+		private void DecodeEightBit ( ImGearRasterPage Page, ImageStream Stream, PaletteHeader Header )
+		{
+			// Figure out the row length of input data.
+			int InputRowLen = (Header.g + 7) >> 3;
+			// Figure out the row length of source DIB.
+			int DIBRowLen = AlignedRowBytes(Page.DIB.Width, 1 << 3);
+			// Create a decoding class to put source data together.
+			GemBytePlaneDecoder Reader = new GemBytePlaneDecoder(Page.DIB.BitDepth, InputRowLen, Header.d, DIBRowLen);
+			ImGearArrayRef pRaster;
+			RasterDib Dib = (RasterDib)Page.DIB;
+
+			byte[] InputRow = new byte[Page.DIB.Width];
+			for ( int y = 0; y < Page.DIB.Height; ++y )
+			{
+				pRaster = Dib.GetRaster ( y );
+				byte[] DestDIB = (byte[])(pRaster.Content);
+				Reader.ReadAndDecodeRow( Stream, InputRow, 0, Page.DIB.Width);
+				Reader.planeCount = 1 ;
+				System.Array.Copy( InputRow, 0, DestDIB, pRaster.Offset, Dib.Width );
+			}
+		}
+
+		public override void DecodePixels(ImGearRasterPage igPage, ImageStream stream, __n4e07408562bedb8b60ce05c1 UniHdr)
+		{
+			PaletteHeader Header = (PaletteHeader)UniHdr;
+			Header.nv ( igPage, stream, Header );
+		}
+
+		private partial class PaletteHeader : __n4e07408562bedb8b60ce05c1
+		{
+			public PaletteHeader()
+				: base()
+			{
+			}
+
+			public void ReadHeaderFields (ImageStream Stream )	
+			{
+				nu = Stream.a();	// ilevel
+				this.b = Stream.a();	//format
+				this.c = Stream.a();	// unused and numbits
+				d = Stream.a();	//ncolors
+				e = Stream.a();
+				f = Stream.a();
+				g = Stream.a();	//cols
+				h = Stream.a();	//rows
+				if (this.b == 9)
+				{
+					i = Stream.a ();
+				}
+				else
+				{
+					i = 0;
+				}
+			}
+
+			public override ImGearCompressions CommonCompression
+			{
+				get
+				{
+					return  ImGearCompressions.None;
+				}
+			}
+		} //end of class
+
+		private class PaletteOptions : __n5feceb66ffc86f38d952786c
+		{
+			public PaletteOptions()
+				: base()
+			{
+			}
+		} //end of class
+	}
+}

@@ -1,0 +1,231 @@
+using System.Collections;
+using b;
+using c;
+using ImageGear.Core;
+using ImageGear.Formats;
+
+#nullable disable
+namespace ImageFormats;
+
+internal partial class VersionedRasterCodec : RasterFormatBase
+{
+  public override SavingParams PrepareSavingParams(
+    ImGearRasterPage page,
+    FormatOptionsBase frmtOptions,
+    ImGearCompressions compression,
+    ImGearSaveOptions saveOptions,
+    bool allocateBuffers)
+  {
+    SavingParams preparedSaveParams = SavingParamsBuilder.a((ImGearPage) page, new ArrayList()
+    {
+      (object) new ColorSpaceDescriptor((ImGearColorSpaceIDs) 2, 8, 0, (object) null)
+    }, saveOptions, allocateBuffers);
+    return preparedSaveParams;
+  }
+
+  public VersionedRasterCodec() => this.p();
+
+  public override ImGearRasterPage CreatePage(FormatHeaderBase formatHeader)
+  {
+    VersionedHeader header = (VersionedHeader) formatHeader;
+    ImGearRasterPage page = (ImGearRasterPage) null;
+    ImGearResolution imGearResolution = new ImGearResolution((ImGearResolutionUnits) 2);
+    imGearResolution.XNumerator = imGearResolution.YNumerator = 300;
+    imGearResolution.XDenominator = imGearResolution.YDenominator = 1;
+    int[] her = new int[1]{ 1 };
+    page = new ImGearRasterPage(header.a.Width, header.a.Height, new ImGearColorSpace((ImGearColorSpaceIDs) 2), her, false);
+    page.DIB.ImageResolution = (IImGearResolution) imGearResolution;
+    page.Metadata.Child = (ImGearMetadataNode) ((FormatHeaderBase) header).a();
+    return page;
+  }
+
+  public override bool CanBeDetected(ImageStream igStream)
+  {
+    if (!igStream.CheckLength(4L))
+      return false;
+    igStream.a((IGByteOrder) 0);
+    short key1 = igStream.a();
+    short key2 = igStream.a();
+    return key1 == (short) 24900 && key2 == (short) 19822 || key1 == c && key2 == d;
+  }
+
+  public override FormatHeaderBase DecodeHeader(
+    ImageStream igStream,
+    int PageNum,
+    bool ReadMetaData,
+    FormatOptionsBase frmtOptions)
+  {
+    int checksum;
+    short[] padding = new short[3];
+    VersionedHeader unHdr = new VersionedHeader();
+    igStream.Seek(0L, (IGSeekOrigin) 0);
+    unHdr.a.Key1 = igStream.a();
+    checksum = unHdr.a.Key1;
+    unHdr.a.Key2 = igStream.a();
+    checksum ^= unHdr.a.Key2;
+    unHdr.a.Width = igStream.a();
+    checksum ^= unHdr.a.Width;
+    unHdr.a.Height = igStream.a();
+    checksum ^= unHdr.a.Height;
+    unHdr.a.XARBitmap = igStream.a();
+    checksum ^= unHdr.a.XARBitmap;
+    unHdr.a.YARBitmap = igStream.a();
+    checksum ^= unHdr.a.YARBitmap;
+    unHdr.a.XARPrinter = igStream.a();
+    checksum ^= unHdr.a.XARPrinter;
+    unHdr.a.YARPrinter = igStream.a();
+    checksum ^= unHdr.a.YARPrinter;
+    unHdr.a.PrinterWidth = igStream.a();
+    checksum ^= unHdr.a.PrinterWidth;
+    unHdr.a.PrinterHeight = igStream.a();
+    checksum ^= unHdr.a.PrinterHeight;
+    unHdr.a.XAspectCorr = igStream.a();
+    checksum ^= unHdr.a.XAspectCorr;
+    unHdr.a.YAspectCorr = igStream.a();
+    checksum ^= unHdr.a.YAspectCorr;
+    unHdr.a.Checksum = igStream.a();
+    checksum ^= unHdr.a.Checksum;
+    padding[0] = igStream.a();
+    padding[1] = igStream.a();
+    padding[2] = igStream.a();
+    unHdr.a.Padding = padding;
+    if (checksum == 0)
+    {
+      if (unHdr.a.Key1 == (short) 24900 && unHdr.a.Key2 == (short) 19822)
+        unHdr.a.Version = 1;
+      else
+        unHdr.a.Version = 2;
+      if (ReadMetaData)
+      {
+        ((FormatHeaderBase) unHdr).a(new ImGearMetadataTree((ImGearMetadataFormats) 9, 9));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1800, (object) unHdr.a.Key1, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1801, (object) unHdr.a.Key2, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1802, (object) unHdr.a.Width, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1803, (object) unHdr.a.Height, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1804, (object) unHdr.a.XARBitmap, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1805, (object) unHdr.a.YARBitmap, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1806, (object) unHdr.a.XARPrinter, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1807, (object) unHdr.a.YARPrinter, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1808, (object) unHdr.a.PrinterWidth, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1809, (object) unHdr.a.PrinterHeight, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1810, (object) unHdr.a.XAspectCorr, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1811, (object) unHdr.a.YAspectCorr, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1812, (object) unHdr.a.Checksum, (ImGearNativeDataTypes) 6, false));
+        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1813, (object) unHdr.a.Padding, (ImGearNativeDataTypes) 3, false));
+      }
+    }
+    return (FormatHeaderBase) unHdr;
+  }
+
+  public override FormatOptionsBase GetOptions() => (FormatOptionsBase) null;
+
+  public override int GetPageCount(ImageStream Stream, FormatOptionsBase FrmtOptions) => 1;
+
+  public override void WritePage(
+    ImGearRasterPage page,
+    ImageStream Stream,
+    int PageNum,
+    ImGearCompressions Compression,
+    ImGearSavingModes SaveMode,
+    ImGearSaveOptions saveOptions,
+    FormatOptionsBase frmtOptions)
+  {
+  }
+
+  private byte[] DecompressRow(byte[] source, int count)
+  {
+    byte[] result = new byte[count];
+    int srcIndex = 0;
+    int dstIndex = 0;
+    int remaining = source.Length;
+    while (count > 0)
+    {
+      if (remaining == 0)
+        break;
+      if ((int) source[srcIndex] == 0)
+      {
+        if (remaining < 3)
+          break;
+        remaining -= 3;
+        byte runLength = source[++srcIndex];
+        byte value = source[++srcIndex];
+        if ((int) runLength > count)
+          break;
+        for (int i = 0; i < (int) runLength; ++i)
+          result[dstIndex++] = value;
+        count -= (int) runLength;
+        ++srcIndex;
+      }
+      else
+      {
+        byte literalLength = source[srcIndex++];
+        if ((int) literalLength > count || (int) literalLength + 1 > remaining)
+          break;
+        for (int i = 0; i < (int) literalLength; ++i)
+          result[dstIndex++] = source[srcIndex++];
+        count -= (int) literalLength;
+        remaining -= (int) literalLength + 1;
+      }
+    }
+    return result;
+  }
+
+  public override void DecodePixels(ImGearRasterPage igPage, ImageStream igStream, FormatHeaderBase UniHdr)
+  {
+    VersionedHeader header = (VersionedHeader) UniHdr;
+    int height = header.a.Height > (short) 0 ? (int) header.a.Height : 0;
+    short[] rowLengths = new short[height];
+    int rowBytes = (igPage.DIB.Width * igPage.DIB.BitDepth + 7 & -8) >> 3;
+    if ((int) header.a.Version == 2)
+    {
+      for (int index = 0; index < height; ++index)
+        rowLengths[index] = igStream.a();
+    }
+    BilevelDib dib = (BilevelDib) igPage.DIB;
+    int[] palette = BitLineConverter.b(((ImGearDIB) dib).Width);
+    for (int index = 0; index < height; ++index)
+    {
+      byte[] row;
+      if ((int) header.a.Version == 2)
+      {
+        int packedLength = rowLengths[index] < (short) 0 ? 0 : (int) rowLengths[index];
+        byte[] packed = new byte[packedLength];
+        igStream.Read(packed, 0, packedLength);
+        row = new byte[rowBytes];
+        row = this.DecompressRow(packed, rowBytes);
+      }
+      else
+      {
+        row = new byte[rowBytes];
+        igStream.Read(row, 0, rowBytes);
+      }
+      BitLineConverter.a(row, 0, palette, ((ImGearDIB) dib).Width);
+      dib.a[index] = BitLineConverter.b(palette);
+    }
+  }
+
+  private partial class VersionedHeader : FormatHeaderBase
+  {
+    public override ImGearCompressions CommonCompression
+    {
+      get
+      {
+        ImGearCompressions commonCompression = (ImGearCompressions) 0;
+        switch ((int) this.a.Version)
+        {
+          case 1:
+            commonCompression = (ImGearCompressions) 1;
+            break;
+          case 2:
+            commonCompression = (ImGearCompressions) 8;
+            break;
+        }
+        return commonCompression;
+      }
+    }
+  }
+
+  private class VersionedFormatOptions : FormatOptionsBase
+  {
+  }
+}

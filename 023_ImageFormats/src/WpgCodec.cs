@@ -1,0 +1,397 @@
+using System;
+using ImageGear.Core;
+using ImageGear.Formats;
+
+namespace ImageFormats
+{
+  internal partial class WpgCodec : c.RasterFormatBase
+  {
+    public override c.SavingParams PrepareSavingParams(
+      ImGearRasterPage page,
+      c.FormatOptions frmtOptions,
+      ImGearCompressions compression,
+      ImGearSaveOptions saveOptions,
+      bool allocateBuffers)
+    {
+      c.SavingParams savingParams = (c.SavingParams) null;
+      return savingParams;
+    }
+
+    public WpgCodec()
+    {
+      this.p();
+      this.InitializeCodec();
+    }
+
+    public override ImGearRasterPage CreatePage(
+      c.FormatHeader formatHeader)
+    {
+      ImGearRasterPage igPage = (ImGearRasterPage) null;
+      WpgCodec.WpgHeader wpgHeader = (WpgCodec.WpgHeader) formatHeader;
+      int[] channelDepths = new int[1] { (int) wpgHeader.fq };
+      igPage = new ImGearRasterPage((int) wpgHeader.fp, (int) wpgHeader.b, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), channelDepths, false);
+      ImGearResolution igResolution = default(ImGearResolution);
+      igResolution.Units = ImGearResolutionUnits.INCHES;
+      igResolution.XNumerator = (int) wpgHeader.fr;
+      igResolution.YNumerator = (int) wpgHeader.e;
+      igResolution.XDenominator = igResolution.YDenominator = 1;
+      igPage.DIB.ImageResolution = (IImGearResolution) igResolution;
+      igPage.Metadata.Child = (ImGearMetadataNode) ((c.FormatHeader) wpgHeader).a();
+      return igPage;
+    }
+
+    public override bool CanBeDetected(b.ImageStream igStream)
+    {
+      bool detected = false;
+      byte[] signature = new byte[10];
+      if (igStream.CheckLength(9L))
+      {
+        signature = igStream.c(signature.Length);
+        if ((int) signature[0] == (int) byte.MaxValue && (int) signature[1] == 87 && ((int) signature[2] == 80 && (int) signature[3] == 67) && ((int) signature[8] == 1 && (int) signature[9] == 22))
+          detected = true;
+      }
+      return detected;
+    }
+
+    public override c.FormatHeader DecodeHeader(
+      b.ImageStream stream,
+      int PageNum,
+      bool ReadMetaData,
+      c.FormatOptions frmtOptions)
+    {
+      WpgCodec.WpgHeader wpgHeader = new WpgCodec.WpgHeader();
+      wpgHeader.ReadFileRecords(stream);
+      if (ReadMetaData)
+        ((c.FormatHeader) wpgHeader).a(new ImGearMetadataTree(ImGearMetadataFormats.FMT_WPG, 39));
+      return (c.FormatHeader) wpgHeader;
+    }
+
+    public override c.FormatOptions GetOptions()
+    {
+      return (c.FormatOptions) null;
+    }
+
+    public override int GetPageCount(b.ImageStream Stream, c.FormatOptions FrmtOptions) => 1;
+
+    public override void WritePage(
+      ImGearRasterPage page,
+      b.ImageStream stream,
+      int pageNum,
+      ImGearCompressions compression,
+      ImGearSavingModes saveMode,
+      ImGearSaveOptions saveOptions,
+      c.FormatOptions frmtOptions)
+    {
+      using (c.SavingParams savingParams = base.a(page, frmtOptions, compression, saveOptions))
+      {
+        if (savingParams == null)
+          ImGearException.ThrowError(ImGearErrorCodes.BAD_COMPRESSION, "The image is incompatible with the output format and/or compression.", (object) 39, (object) (int) compression);
+      }
+    }
+
+    private void InitializeCodec()
+    {
+    }
+
+    private int GetRowLength(WpgCodec.WpgHeader header)
+    {
+      int rowLength = (int) (header.fp / (8 / header.fq));
+      if (header.fp % (8 / header.fq) > 0)
+        ++rowLength;
+      return rowLength;
+    }
+
+    private void DecodeBilevelRows(b.ImageStream stream, b.BilevelDib dib, WpgCodec.WpgHeader header)
+    {
+      int length = this.GetRowLength(header);
+      ByteRunDecoder decoder = new ByteRunDecoder();
+      byte[] rowBuffer = new byte[length];
+      int RunLength = 0;
+      int[] p = global::b.BitLineConverter.b(dib.Width);
+      int row = 0;
+      while (row < header.b)
+      {
+        decoder.DecodeRuns(stream, rowBuffer, 0, length, ref RunLength);
+        if (RunLength > 0)
+        {
+          while (row < header.b && RunLength > 0)
+          {
+            --RunLength;
+            dib.a[row] = global::b.BitLineConverter.b(p);
+            ++row;
+          }
+        }
+        else
+        {
+          global::b.BitLineConverter.a(rowBuffer, 0, p, dib.Width);
+          dib.a[row] = global::b.BitLineConverter.b(p);
+          ++row;
+        }
+      }
+    }
+
+    private void Decode4BitRows(b.ImageStream stream, b.RasterDib dib, WpgCodec.WpgHeader header)
+    {
+      int length = this.GetRowLength(header);
+      ImGearArrayRef previousRow;
+      ImGearArrayRef currentRow;
+      ByteRunDecoder decoder = new ByteRunDecoder();
+      byte[] rowBuffer = new byte[length];
+      int RunLength = 0;
+      int row = 0;
+      while (row < header.b)
+      {
+        decoder.DecodeRuns(stream, rowBuffer, 0, length, ref RunLength);
+        if (RunLength > 0)
+        {
+          if (row == 0)
+            ImGearException.ThrowError(ImGearErrorCodes.BAD_IMAGE_FORMAT, "Row repeat found before the first row.");
+          while (row < header.b && RunLength > 0)
+          {
+            --RunLength;
+            previousRow = dib.GetRaster(row - 1);
+            currentRow = dib.GetRaster(row);
+            Array.Copy((Array) currentRow.Content, previousRow.Offset, (Array) currentRow.Content, currentRow.Offset, dib.Width);
+            ++row;
+          }
+        }
+        else
+        {
+          currentRow = dib.GetRaster(row);
+          global::b.BitLineConverter.g(rowBuffer, 0, (byte[]) currentRow.Content, currentRow.Offset, dib.Width);
+          ++row;
+        }
+      }
+    }
+
+    private void Decode8BitRows(b.ImageStream stream, b.RasterDib dib, WpgCodec.WpgHeader header)
+    {
+      int length = this.GetRowLength(header);
+      ByteRunDecoder decoder = new ByteRunDecoder();
+      int RunLength = 0;
+      ImGearArrayRef currentRow = dib.GetRaster(0);
+      byte[] content = (byte[]) currentRow.Content;
+      int row = 0;
+      while (row < header.b)
+      {
+        currentRow = dib.GetRaster(row);
+        decoder.DecodeRuns(stream, content, currentRow.Offset, length, ref RunLength);
+        if (RunLength > 0)
+        {
+          if (row == 0)
+            ImGearException.ThrowError(ImGearErrorCodes.BAD_IMAGE_FORMAT, "Row repeat found before the first row.");
+          while (row < header.b && RunLength > 0)
+          {
+            --RunLength;
+            ImGearArrayRef previousRow = dib.GetRaster(row - 1);
+            currentRow = dib.GetRaster(row);
+            Array.Copy((Array) content, previousRow.Offset, (Array) content, currentRow.Offset, length);
+            ++row;
+          }
+        }
+        else
+          ++row;
+      }
+    }
+
+    public override void DecodePixels(
+      ImGearRasterPage igPage,
+      b.ImageStream stream,
+      c.FormatHeader UniHdr)
+    {
+      WpgCodec.WpgHeader header = (WpgCodec.WpgHeader) UniHdr;
+      stream.Seek((long) header.fs, IGSeekOrigin.Begin);
+      if (header.f == 1)
+        header.ReadBitmapHeader(stream);
+      else
+        header.ReadExtendedHeader(stream);
+      switch (igPage.DIB.ChannelDepths[0])
+      {
+        case 1:
+          this.DecodeBilevelRows(stream, (b.BilevelDib) igPage.DIB, header);
+          break;
+        case 4:
+          this.Decode4BitRows(stream, (b.RasterDib) igPage.DIB, header);
+          break;
+        case 8:
+          this.Decode8BitRows(stream, (b.RasterDib) igPage.DIB, header);
+          break;
+      }
+    }
+
+    private partial class WpgHeader : c.FormatHeader
+    {
+      public WpgHeader() => this.fl.fileid = new byte[4];
+
+      public void ReadBitmapHeader(b.ImageStream g)
+      {
+        this.fn.width = (ushort) g.a();
+        this.fn.height = (ushort) g.a();
+        this.fn.depth = (ushort) g.a();
+        this.fn.hres = (ushort) g.a();
+        this.fn.vres = (ushort) g.a();
+      }
+
+      public void ReadExtendedHeader(b.ImageStream g)
+      {
+        this.fo.angle = (ushort) g.a();
+        this.fo.x1 = (ushort) g.a();
+        this.fo.y2 = (ushort) g.a();
+        this.fo.x2 = (ushort) g.a();
+        this.fo.y1 = (ushort) g.a();
+        this.fo.width = (ushort) g.a();
+        this.fo.height = (ushort) g.a();
+        this.fo.depth = (ushort) g.a();
+        this.fo.hres = (ushort) g.a();
+        this.fo.vres = (ushort) g.a();
+      }
+
+      public void ReadFileRecords(b.ImageStream g)
+      {
+        g.a(IGByteOrder.IG_BYTE_ORDER_MOT);
+        this.fl.fileid = g.c(this.fl.fileid.Length);
+        this.fl.start = (uint) g.b9();
+        this.fl.product = g.ReadByte();
+        this.fl.filetype = g.ReadByte();
+        this.fl.major = g.ReadByte();
+        this.fl.minor = g.ReadByte();
+        this.fl.key = (ushort) g.a();
+        this.fl.reserved = (ushort) g.a();
+        long position = g.Position;
+        this.f = (byte) 0;
+        uint recordLength = 0;
+        byte[] palette = new byte[1];
+        bool hasPalette = false;
+        while (g.Position != g.Length - 1L)
+        {
+          byte lengthForm;
+          WpgCodec.WpgHeader.WPG_RECORD wpgRecord;
+          wpgRecord.type = g.ReadByte();
+          if ((int) wpgRecord.type != 16)
+          {
+            wpgRecord.length = g.ReadByte();
+            wpgRecord.length2 = g.ReadByte();
+            wpgRecord.length3 = g.ReadByte();
+            wpgRecord.length4 = g.ReadByte();
+            wpgRecord.length5 = g.ReadByte();
+            position += 2L;
+            if ((int) wpgRecord.length == (int) byte.MaxValue)
+            {
+              lengthForm = (byte) 1;
+              position += 2L;
+              if ((int) wpgRecord.length3 > 127)
+              {
+                lengthForm = (byte) 2;
+                position += 2L;
+              }
+            }
+            else
+              lengthForm = (byte) 0;
+            switch (lengthForm)
+            {
+              case 0:
+                recordLength = (uint) wpgRecord.length;
+                break;
+              case 1:
+                recordLength = (uint) ((int) wpgRecord.length3 << 8) + (uint) wpgRecord.length2;
+                break;
+              case 2:
+                recordLength = (uint) (((int) wpgRecord.length3 & (int) sbyte.MaxValue) << 24) + ((uint) wpgRecord.length2 << 16) + ((uint) wpgRecord.length5 << 8) + (uint) wpgRecord.length4;
+                break;
+            }
+            g.Seek(position, IGSeekOrigin.Begin);
+            switch (wpgRecord.type)
+            {
+              case 11:
+                this.fs = (uint) position;
+                this.f = (byte) 1;
+                this.ReadBitmapHeader(g);
+                this.fp = (uint) this.fn.width;
+                this.b = (uint) this.fn.height;
+                this.fq = (byte) this.fn.depth;
+                this.fr = (byte) this.fn.hres;
+                this.e = (byte) this.fn.vres;
+                break;
+              case 14:
+                if (recordLength < 780U)
+                {
+                  palette = g.c((int) recordLength);
+                  hasPalette = true;
+                }
+                break;
+              case 15:
+                this.fm.startdata = (ushort) g.a();
+                this.fm.count = (ushort) g.a();
+                this.fm.width = (ushort) g.a();
+                this.fm.height = (ushort) g.a();
+                break;
+              case 20:
+                this.fs = (uint) position;
+                this.f = (byte) 2;
+                this.ReadExtendedHeader(g);
+                this.fp = (uint) this.fo.width;
+                this.b = (uint) this.fo.height;
+                this.fq = (byte) this.fo.depth;
+                this.fr = (byte) this.fo.hres;
+                this.e = (byte) this.fo.vres;
+                break;
+            }
+          }
+          else
+            break;
+          if (this.f > (byte) 0)
+          {
+            if ((int) this.fq < 24 && hasPalette)
+              break;
+            if ((int) this.fq == 24)
+              break;
+          }
+          position += (long) recordLength;
+          g.Seek(position, IGSeekOrigin.Begin);
+        }
+        if (this.f == (byte) 0 || this.fq == (byte) 0 || this.fp == 0U || (int) this.b == 0)
+        {
+          ImGearException.ThrowError(ImGearErrorCodes.BAD_IMAGE_FORMAT, "Image type or depth or width or height is 0.");
+        }
+        else
+        {
+          switch (this.fq)
+          {
+            case 1:
+              this.a(new ImGearRGBQuad[2]);
+              this.a()[0].Red = (byte) 0;
+              this.a()[0].Green = (byte) 0;
+              this.a()[0].Blue = (byte) 0;
+              this.a()[1].Red = (byte) byte.MaxValue;
+              this.a()[1].Green = (byte) byte.MaxValue;
+              this.a()[1].Blue = (byte) byte.MaxValue;
+              break;
+            case 4:
+            case 8:
+              if (hasPalette)
+              {
+                this.a(new ImGearRGBQuad[global::b.ColorTableFactory.n((int) this.fq)]);
+                int entry = 0;
+                int offset;
+                for (offset = 4; entry < this.a().Length && palette.Length > offset + 2; ++offset)
+                {
+                  this.a()[entry].Red = palette[offset];
+                  this.a()[entry].Green = palette[++offset];
+                  this.a()[entry].Blue = palette[++offset];
+                  ++entry;
+                }
+                break;
+              }
+              break;
+          }
+        }
+      }
+
+      public override ImGearCompressions CommonCompression => ImGearCompressions.WPG;
+    }
+
+    private class WpgOptions : c.FormatOptions
+    {
+    }
+  }
+}

@@ -1,0 +1,303 @@
+Option Explicit On
+
+Imports System
+Imports System.Runtime.InteropServices
+Imports GalraNo.Core
+Imports GalraNo.Epm.Components.Misc.MITAREXMisc
+
+Partial Public Class MITAREXMisc
+	Inherits MarshalByRefObject
+
+End Class
+
+#Region " MITAREXMisc Constants "
+
+''' <summary>
+''' ngNoFilter is 0, so an unassigned variable of this type means no filter.
+''' </summary>
+Public Enum AgeComboSelections
+	ngGreaterThanOrEqual = 1
+	ngGreaterThan = 2
+	ngLessThanOrEqual = 3
+	ngLessThan = 4
+	ngEqual = 5
+	ngNotEqual = 6
+	ngBetween = 7
+	ngNoFilter = 0
+End Enum
+
+''' <summary>
+''' Values run from 1 to 23 with no zero member, so an unassigned variable matches no claim type.
+''' </summary>
+Public Enum ClaimTypeEnum
+	ngClaimTypeSelfpay = 1
+	ngClaimTypeCentralCertification = 2
+	ngClaimTypeOtherNonFederal = 3
+	ngClaimTypePreferredProviderOrg = 4
+	ngClaimTypePointofService = 5
+	ngClaimTypeExclusiveProviderOrg = 6
+	ngClaimTypeIndemnityInsurance = 7
+	ngClaimTypeHMOMedicareRisk = 8
+	ngClaimTypeAutomobileMedical = 9
+	ngClaimTypeBlueCrossBlueShield = 10
+	ngClaimTypeChampus = 11
+	ngClaimTypeCommercialInsurance = 12
+	ngClaimTypeDisability = 13
+	ngClaimTypeHMO = 14
+	ngClaimTypeLiability = 15
+	ngClaimTypeLiabilityMedical = 16
+	ngClaimTypeMedicarePartB = 17
+	ngClaimTypeMedicaid = 18
+	ngClaimTypeOtherFederalProgram = 19
+	ngClaimTypeTitleV = 20
+	ngClaimTypeVeteranAdministrationPlan = 21
+	ngClaimTypeWorkersCompHealthClaim = 22
+	ngClaimTypeMutuallyDefined = 23
+End Enum
+
+''' <summary>
+''' ngContractEditModNone is 0, the default of an unassigned variable.
+''' </summary>
+Public Enum ContractEditModule
+	ngContractEditModNone = 0
+	ngContractEditModApptSched = 1
+	ngContractEditModBalCntrl = 2
+	ngContractEditModBillProc = 3
+	ngContractEditModChgEntry = 4
+	ngContractEditModInsMod = 5
+	ngContractEditModPayEntry = 6
+End Enum
+
+Public Enum ControlBackColors
+	mmNotePadYellow = 1
+End Enum
+
+''' <summary>
+''' Values are powers of two, so they can be combined with Or. For example, AMEX Or VISA = 9 and can
+''' be tested bit by bit.
+''' </summary>
+Public Enum CreditCardValues
+	mmAMEX = 1
+	mmDiscover = 2
+	mmMasterCard = 4
+	mmVISA = 8
+End Enum
+
+''' <summary>
+''' No member uses 26, and ngNoFilter is 20, not 0. An unassigned variable therefore matches no
+''' member. New entries need an unused number.
+''' </summary>
+Public Enum DateComboSelections
+	mmDtToday = 1
+	mmDtMonthToDate = 2
+	mmDtCurrentWeek = 3
+	mmDtLastWeek = 4
+	mmDtCurrentMonth = 5
+	mmDtCurrentYear = 6
+	mmDtYearToDate = 7
+	mmDtLastMonth = 8
+	mmDtLastYear = 9
+	mmDtLast30Days = 10
+	mmDtLast60Days = 11
+	mmDtLast90Days = 12
+	mmDtFirstQuarter = 13
+	mmDtSecondQuarter = 14
+	mmDtThirdQuarter = 15
+	mmDtFourthQuarter = 16
+	mmDtAllToDate = 17
+	mmDtCustomDate = 18
+	mmDtYesterday = 19
+	mmDtNoFilter = 20
+	mmDtTomorrow = 21
+	mmDtNextMonth = 22
+	mmDtNextWeek = 23
+	mmDtNextWeekDay = 24
+	mmDtToEndOfMonth = 25
+	mmDtLast2Years = 27
+	mmDtLast3Years = 28
+	mmDtLastWeekDay = 29
+	mmDtFiscalCurrentYear = 30
+	mmDtFiscalYearToDate = 31
+	mmDtFiscalLastYear = 32
+	mmDtFiscalLast2Years = 33
+	mmDtFiscalLast3Years = 34
+End Enum
+
+''' <summary>
+''' Undefined is 0, the default of an unassigned variable.
+''' </summary>
+Public Enum EmployerLookupSearchMode
+	ngEmployerLookupSearchUndefined = 0
+	ngEmployerLookupSearchLookup = 1		'output result to the Lookup screen
+	ngEmployerLookupSearchChartGuar = 2		'output result to the Guarantor panel
+	ngEmployerLookupSearchEncGuar = 3		'output result to the Encounter Maint Guar screen
+	ngEmployerLookupSearchInsEmp = 4		'output result to the Employer defined in insurance dialog
+End Enum
+
+'not used in the PIMS
+Public Enum HelpFileEnum
+	GalraNo_EPM = 0
+	GalraNo_ICS = 1
+	GalraNo_BBP = 2
+End Enum
+
+''' <summary>
+''' Numbering has gaps, so code must not assume every value in a range is a member.
+''' </summary>
+Public Enum HelpTopicEnum
+	Account_Lookup = 1 'This is the help topic from #1 to #32 remained unchanged from their VB DLL
+	Account_Profile = 2
+	Add_EHR_Task = 3
+	Add_Person = 4
+	Add_Task = 5
+	Advisor = 6
+	Appt_Book = 7
+	Appt_Lookup = 8
+	Schedule_Prefs = 9
+	Search_Ahead = 10
+	Balance_Control = 11
+	Batch_Post = 12
+	Charge_Post = 13
+	Encounter = 14
+	Eligibility_Lookup = 15
+	Employer_Lookup = 16
+	Encounter_Bill = 17
+	Encounter_Claim_Requests = 18
+	Encounter_Lookup = 19
+	Enterprise_Prefs = 20
+	Fee_Ticket_Lookup = 21
+	Archive_Search = 22
+	Image_Maintenance = 23
+	Item_Bill_Encounter = 24
+	Load_Schedule = 25
+	GalraNo_Mailbox = 26
+	Patient_Chart = 27
+	Patient_Lookup = 28
+	Patient_Statement = 29
+	Payment_Entry = 30
+	People_Lookup = 31
+	Practice_Prefs = 32
+	Schedule_Admin = 33
+	Session_Settings = 34
+	Sig_Event_Info = 35
+	Waitlist_Lookup = 36
+	Worklog = 37
+
+	User_Prefs = 38
+
+	'Add the following to main
+	EightThreeSeven_837_File_Creation = 39
+
+	''' <summary>
+	''' No member uses 40 to 42.
+	''' </summary>
+	Image_Lookup = 43
+	File = 44
+	Image_Viewer = 45
+	Batch_Header = 46
+	AA_Setup = 47
+	Security_Groups = 48
+	Create_Task = 49
+	Image_Batches = 50
+
+	'Add the following to patch 3.8
+
+	Pack_List = 54
+	''' <summary>
+	''' No member uses 51 to 53.
+	''' </summary>
+	Hist_List = 55
+	Pack_Prop_Tasks = 56
+	Job_Props = 57
+	Sched_Props = 58
+
+	'Add the following to patch 3.9
+	BBP_Sys_Prefs = 59
+
+	'Add the following to patch 4.1
+    BBP_Email = 60 'TechTrak PAN-1080
+End Enum
+
+''' <summary>
+''' Values run from 1 to 24 with no zero member.
+''' </summary>
+Public Enum InsuranceTypeEnum
+	ngInsTypeMedigapPartB = 1
+	ngInsTypeAutoInsurancePolicy = 2
+	ngInsTypeCommercial = 3
+	ngInsTypeMedicareConditionalPrimary = 4
+	ngInsTypeGroupPolicy = 5
+	ngInsTypeHMO = 6
+	ngInsTypeIndividualPolicy = 7
+	ngInsTypeLongTermPolicy = 8
+	ngInsTypeLitigation = 9
+	ngInsTypeMedicarePartB = 10
+	ngInsTypeMedicaid = 11
+	ngInsTypeMedicarePrimary = 12
+	ngInsTypeOther = 13
+	ngInsTypePersonalPayemnt = 14
+	ngInsTypeSupplementalPolicy = 15
+	ngInsTypeMedicareSecWorkingAgeBeneficiary = 16
+	ngInsTypeMedicareSecEndStageRenal = 17
+	ngInsTypeMedicareSecNoFault = 18
+	ngInsTypeMedicareSecWorkersComp = 19
+	ngInsTypeMedicareSecPublicHealth = 20
+	ngInsTypeMedicareSecBlackLung = 21
+	ngInsTypeMedicareSecVeteransAdmin = 22
+	ngInsTypeMedicareSecDisabledBene = 23
+	ngInsTypeMedicareSecOtherLiability = 24
+End Enum
+
+Public Enum LocaleConstants
+	mmLocaleEnglish = 1
+	mmLocaleJapanese = 2
+End Enum
+
+''' <summary>
+''' Undefined is 0. ngLookupStatusFoundEmployer takes the next free value, 5.
+''' </summary>
+Public Enum LookupSearchStatus
+	ngLookupStatusUndefined = 0
+	ngLookupStatusFoundPerson = 1
+	ngLookupStatusFoundPatient = 2
+	ngLookupStatusNewPerson = 3
+	ngLookupStatusCancelled = 4
+	ngLookupStatusFoundEmployer = 5
+End Enum
+
+''' <summary>
+''' None is 2, not 0, so an unassigned variable is neither Question nor None.
+''' </summary>
+Public Enum NGMessageBoxIcon
+	Question = 1
+	None = 2
+End Enum
+
+''' <summary>
+''' Undefined is 0, the default of an unassigned variable.
+''' </summary>
+Public Enum SourceApplication
+	ngSourceUndefined = 0
+	ngSourceEMR = 1
+	ngSourceEPM = 2
+	ngSourceFileMaint = 3
+	ngSourceOptik = 4
+	ngSourceNextMD = 5
+	ngSourceICS = 6
+	ngSourceScanChargeImport = 7
+	ngSourceDashboard = 8
+	ngSourceEDR = 9
+End Enum
+
+''' <summary>
+''' Undefined is 0, the default of an unassigned variable.
+''' </summary>
+Public Enum SourceCallingForm
+	ngSourceCallingFormUndefined = 0
+	ngSourceCallingFormChart = 1
+	ngSourceCallingFormEncounter = 2
+	ngSourceCallingFormScheduling = 3
+	ngSourceCallingFormSchedulingToolTip = 4
+End Enum
+
+#End Region

@@ -1,0 +1,56 @@
+namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
+{
+    /// <summary>
+    /// Mirrors IVendorSubmitPaymentResponse and adds CreditID. VendorSOFTranID and TransactionId
+    /// are not declared here.
+    /// </summary>
+    public interface IVendorCreditResponse
+    {
+        StatementPaymentException InnerException { get; set; }
+        string AddressVerificationResponseCode { get; set; }
+        string AddressVerificationResponseDescription { get; set; }
+        string AuthorizationNumber { get; set; }
+        string AuthorizationText { get; set; }
+        string BatchID { get; set; }
+        string CardVerificationResponseCode { get; set; }
+        string CardVerificationResponseDescription { get; set; }
+        string InstaMedAccountID { get; set; }
+        /// <summary>
+        /// The lower-case name is part of the contract. Implementations must match it exactly.
+        /// </summary>
+        string interfaceTransactionStatus { get; set; }
+        string MarketSegment { get; set; }
+        string MerchantID { get; set; }
+        string PaymentPlanID { get; set; }
+        string PrimaryTransactionID { get; set; }
+        string ReasonCode { get; set; }
+        string ReasonText { get; set; }
+        string ResponseCode { get; set; }
+        string ResponseMessage { get; set; }
+        string StoreID { get; set; }
+        string TerminalID { get; set; }
+        string TransactionCode { get; set; }
+        string VendorTransactionID { get; set; }
+        string TransUIDToVendor { get; set; }
+        string ConfirmationCode { get; set; }
+        string SecurityCodeException { get; set; }
+        string PaymentException { get; set; }
+        string ExceptionCode { get; set; }
+        string ExceptionMessage { get; set; }
+        string AVSCode { get; set; }
+        string SettledDate { get; set; }
+        string PostedDate { get; set; }
+        string Amount { get; set; }
+        string CVV2Code { get; set; }
+        string ECheckSuccess { get; set; }
+        string Status { get; set; }
+        /// <summary>
+        /// mmNone (0) is the default, so an implementation that never sets this reports no
+        /// validation error.
+        /// </summary>
+        ValidationErrorCodes ValidationErrorCode { get; set; }
+        string ETransType { get; set; }
+        string ETCardType { get; set; }
+        string CreditID { get; set; }
+    }
+}

@@ -1,0 +1,36 @@
+''' <summary>
+''' Single codes, not bits: test with =, since &amp;H7FF3 And &amp;H7FF0 is nonzero. &amp;H6Fxx
+''' values carry the printer names, &amp;H4Fxx the file-name ones.
+''' </summary>
+Public Enum MMCommonDialogErrorFlags
+    MM_ER_ALLOC = &H7FF0
+    MM_ER_CANCEL = &H7FF3
+    ''' <summary>
+    ''' Integer 32768 here, not -32768.
+    ''' </summary>
+    MM_ER_DIALOGFAILURE = &H8000
+    MM_ER_FINDRESFAILURE = &H7FF9
+    MM_ER_HELP = &H7FEF
+    MM_ER_INITIALIZATION = &H7FFD
+    MM_ER_LOADRESFAILURE = &H7FF8
+    MM_ER_LOCKRESFAILURE = &H7FF7
+    MM_ER_MEMALLOCFAILURE = &H7FF6
+    MM_ER_MEMLOCKFAILURE = &H7FF5
+    MM_ER_NOFONTS = &H5FFE
+    MM_ER_BUFFERTOSMALL = &H4FFC
+    MM_ER_INVALIDFILENAME = &H4FFD
+    MM_ER_SUBCLASSFAILURE = &H4FFE
+    MM_ER_CREATEICFAILURE = &H6FF5
+    MM_ER_DNDMMISMATCH = &H6FF6
+    MM_ER_GETDEVMODEFAIL = &H6FFA
+    MM_ER_INITFAILURE = &H6FF9
+    MM_ER_LOADDRVFAILURE = &H6FFB
+    MM_ER_LOADSTRFAILURE = &H7FFA
+    MM_ER_NODEFAULTPRN = &H6FF7
+    MM_ER_NODEVICES = &H6FF8
+    MM_ER_PARSEFAILURE = &H6FFD
+    MM_ER_PRINTERCODES = &H6FFF
+    MM_ER_PRINTERNOTFOUND = &H6FF4
+    MM_ER_RETDEFFAILURE = &H6FFC
+    MM_ER_SETUPFAILURE = &H6FFE
+End Enum

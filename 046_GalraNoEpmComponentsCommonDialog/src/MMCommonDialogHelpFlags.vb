@@ -1,0 +1,18 @@
+''' <summary>
+''' Commands, not bits (&amp;H9 = &amp;H8 Or &amp;H1). INDEX and CONTENTS share 3; SETINDEX and
+''' SETCONTENTS share 5.
+''' </summary>
+Public Enum MMCommonDialogHelpFlags
+    MM_HP_HELPCOMMANDHELP = &H102
+    MM_HP_HELPCONTENTS = &H3
+    MM_HP_HELPCONTEXT = &H1
+    MM_HP_HELPCONTEXTPOPUP = &H8
+    MM_HP_HELPFORCEFILE = &H9
+    MM_HP_HELPHELPONHELP = &H4
+    MM_HP_HELPINDEX = &H3
+    MM_HP_HELPKEY = &H101
+    MM_HP_HELPPARTIALKEY = &H105
+    MM_HP_HELPQUIT = &H2
+    MM_HP_HELPSETCONTENTS = &H5
+    MM_HP_HELPSETINDEX = &H5
+End Enum

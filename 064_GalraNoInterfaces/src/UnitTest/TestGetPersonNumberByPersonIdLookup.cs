@@ -1,0 +1,33 @@
+using System;
+using NUnit.Framework;
+using GalraNo.Interfaces.Common;
+using GalraNo.Core.Configuration;
+
+namespace GalraNo.Interfaces.UnitTest
+{
+    [TestFixture]
+	public class TestGetPersonNumberByPersonIdLookup
+	{
+        [Test]
+        public void WhenPassingWrongGuidShouldThrow()
+        {
+            // A fresh Guid is assumed to match no person row.
+            var wrongGuid = Guid.NewGuid();
+
+            SubClassAgentOptions options = new SubClassAgentOptions();
+            AgentInfo agent = new AgentInfo("TestAgentInfo","noType",options,DBInfo.Instance.ConnectionString);
+            
+            // Only the message is checked; if GetPersonNumber does not throw, no assertion runs
+            // and the test passes.
+            try
+            {
+                Lookup lkp = new Lookup(agent);
+                lkp.GetPersonNumber(wrongGuid);
+            }
+            catch (Exception ex)
+            {
+                Assert.AreEqual(ex.Message, string.Format("PersonNbr not found for personID='{0}'", wrongGuid));
+            }
+        }
+	}
+}

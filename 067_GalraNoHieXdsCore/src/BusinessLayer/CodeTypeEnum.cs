@@ -1,0 +1,20 @@
+namespace GalraNo.Hie.Xds.Core.BusinessLayer
+{
+    public enum CodeTypeEnum
+    {
+        /// <summary>
+        /// None is the zero value, so an unset field reads as None.
+        /// </summary>
+        None,
+        ContentTypeCode,
+        ClassCode,
+        ConfidentialityCode,
+        FormatCode,
+        HealthcareFacilityTypeCode,
+        PracticeSettingCode,
+        EventCodeList,
+        CodeList,
+        TypeCode,
+        AssociationDocument
+    }
+}

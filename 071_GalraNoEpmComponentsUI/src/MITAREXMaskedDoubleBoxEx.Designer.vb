@@ -1,0 +1,6 @@
+Partial Class MITAREXMaskedDoubleBoxEx
+
+    Private Sub InitializeComponent()
+    End Sub
+
+End Class

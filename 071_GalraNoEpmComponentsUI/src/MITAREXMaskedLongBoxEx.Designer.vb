@@ -1,0 +1,6 @@
+Partial Class MITAREXMaskedLongBoxEx
+
+    Private Sub InitializeComponent()
+    End Sub
+
+End Class

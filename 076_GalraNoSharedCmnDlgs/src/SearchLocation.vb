@@ -1,0 +1,124 @@
+Option Strict Off
+Option Explicit On
+
+Imports NGSearchDialogs = GalraNo.[Shared].Interfaces.Searches
+Imports VB = Microsoft.VisualBasic
+
+''' <summary>
+''' Wrapper over frmLocations. It adds a locations string that is handed to the form on each Show.
+''' </summary>
+<System.Runtime.InteropServices.ProgId("SearchLocation_NET.SearchLocation")> Public Class SearchLocation
+
+    Private mvarConnectionString As String
+    Private mvarRetXML As String
+    Private mvarSearchReturnMode As NGSearchDialogs.RETURN_MODE
+    Private mbHideCancel As Boolean
+
+    Private msConnStr As String
+
+    Dim instanceMgr As GalraNo.Core.InstanceMgr = New GalraNo.Core.InstanceMgr("NGCmnDlgs")
+    Private mcDBClient As GalraNo.Data.DatabaseClient
+    Private msRetXML As String
+    ''' <summary>
+    ''' Nothing until LocationsString is set. It is passed to the dialog as it stands on every Show.
+    ''' </summary>
+    Private msLocationsString As String
+
+    Public Property RetXML() As String
+        Get
+            RetXML = msRetXML
+        End Get
+        Set(ByVal Value As String)
+            'used when assigning a value to the property, on the left side of an assignment.
+            'Syntax: X.RetXML = 5
+            msRetXML = Value
+        End Set
+    End Property
+
+    Public Property ConnectionString() As String
+        Get
+            'used when retrieving value of a property, on the right side of an assignment.
+            'Syntax: Debug.Print X.ConnectionString
+            ConnectionString = msConnStr
+        End Get
+        Set(ByVal Value As String)
+            'used when assigning a value to the property, on the left side of an assignment.
+            'Syntax: X.ConnectionString = 5
+            If Len(Value) = 0 Then
+                ' An empty value only shows a message box. The earlier string is kept and nothing
+                ' is raised.
+                MsgBox("Connection cannot be initialized with empty Connection String.", MsgBoxStyle.Exclamation, "ConnectionString Property")
+            Else
+                If msConnStr = Value Then ' just return if same value
+                    Exit Property
+                End If
+
+                msConnStr = Value
+            End If
+
+        End Set
+
+    End Property
+
+    Public Property SearchReturnMode() As NGSearchDialogs.RETURN_MODE
+        Get
+            SearchReturnMode = mvarSearchReturnMode
+        End Get
+        Set(ByVal Value As NGSearchDialogs.RETURN_MODE)
+            mvarSearchReturnMode = Value
+        End Set
+    End Property
+
+    Public Property LocationsString() As String
+        Get
+            LocationsString = msLocationsString
+        End Get
+        Set(ByVal Value As String)
+            msLocationsString = Value
+        End Set
+    End Property
+
+    Public Property HideCancelBtn() As Boolean
+        Get
+            Return mbHideCancel
+        End Get
+        Set(value As Boolean)
+            mbHideCancel = value
+        End Set
+    End Property
+
+    Public Sub Init(ByRef cDBClient As GalraNo.Data.DatabaseClient)
+
+        If Not (cDBClient Is Nothing) Then
+            mcDBClient = cDBClient
+            ' Init clears the connection string, so a value assigned before Init is lost.
+            msConnStr = ""
+        Else
+            ' A null client raises error 2010 and leaves any earlier client in place.
+            Err.Raise(2010, "SearchLocation.Init", "Connection was not initialized.")
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' sXML is the dialog's starting XML and is overwritten with its RetXML once the form closes.
+    ''' </summary>
+    Public Sub Show(ByRef sXML As String)
+        Dim frmLocationsDialog As frmLocations
+
+        frmLocationsDialog = New frmLocations
+        'UPGRADE_WARNING: Couldn't resolve default property of object SearchLocation.mcDBClient. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
+        'UPGRADE_WARNING: Couldn't resolve default property of object SearchLocation.mvarSearchReturnMode. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
+        'UPGRADE_WARNING: Couldn't resolve default property of object HideCancelBtn. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
+        frmLocationsDialog.Init(mcDBClient, sXML, mvarSearchReturnMode, mbHideCancel)
+        ' Set after Init but before ShowDialog, so the form has the value before it is displayed.
+        frmLocationsDialog.LocationsString = msLocationsString
+        frmLocationsDialog.ShowDialog()
+
+        sXML = frmLocationsDialog.RetXML
+
+        ' This only drops the local reference; the form is not disposed here.
+        frmLocationsDialog = Nothing
+
+    End Sub
+End Class

@@ -1,0 +1,26 @@
+using System.ComponentModel;
+using System.Runtime.Serialization;
+
+namespace GalraNo.Hie.Configuration.ConfigSections
+{
+  [DataContract(Namespace = "")]
+  public enum LogFileSize
+  {
+    // size is represented in MB
+    [EnumMember]
+    [Description("2 MB")]
+    Two,
+    [EnumMember]
+    [Description("5 MB")]
+    Five,
+    [EnumMember]
+    [Description("10 MB")]
+    Ten,
+    [EnumMember]
+    [Description("20 MB")]
+    Twenty,
+    [EnumMember]
+    [Description("50 MB")]
+    Fifty
+  }
+}

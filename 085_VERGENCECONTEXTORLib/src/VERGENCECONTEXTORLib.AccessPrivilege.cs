@@ -1,0 +1,18 @@
+using System;
+using System.Runtime.InteropServices;
+
+namespace VERGENCECONTEXTORLib
+{
+	[Guid("A3E26FC8-5C01-11D3-8727-0060B0B5E137")]
+	public enum AccessPrivilege
+	{
+		/// <summary>
+		/// Values start at 1, so default(AccessPrivilege), which is 0, matches no named member.
+		/// </summary>
+		ApNone = 1,
+
+		ApGet,
+
+		ApSet
+	}
+}

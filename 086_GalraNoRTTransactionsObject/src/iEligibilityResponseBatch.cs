@@ -1,0 +1,79 @@
+using System;
+using System.Xml.Serialization;
+
+namespace GalraNo.RT.TransactionsObject
+{
+    /// <summary>
+    /// Contains a batch of eligibility response (X12 271) messages.
+    /// </summary>
+    public interface iEligibilityResponseBatch
+    {
+        /// <summary>
+        /// Interchange Control Header
+        /// </summary>
+        [XmlElement]
+        ISA ISA { get; set; }
+        /// <summary>
+        /// Functional Group Header
+        /// </summary>
+        [XmlElement]
+        GS GS { get; set; }
+        /// <summary>
+        /// Functional Group Trailer
+        /// </summary>
+        [XmlElement]
+        GE GE { get; set; }
+        /// <summary>
+        /// Interchange Control Trailer
+        /// </summary>
+        [XmlElement]
+        IEA IEA { get; set; }
+        /// <summary>
+        /// Interchange Acknowledgement
+        /// </summary>
+        [XmlElement]
+        InterchangeAcknowledgment InterchangeAcknowledgment { get; set; }
+        /// <summary>
+        /// Interchange Delivery Notice
+        /// </summary>
+        [XmlElement]
+        InterchangeDeliveryNotice InterchangeDeliveryNotice { get; set; }
+        /// <summary>
+        /// Raw X12 271 message
+        /// </summary>
+        [XmlElement]
+        string X12 { get; set; }
+        /// <summary>
+        /// AKA Batch ID (primary key in RTS database)
+        /// </summary>
+        [XmlElement]
+        string RTSTransactionID { get; set; }
+        /// <summary>
+        /// <para>Date the batch was sent to the clearinghouse.</para>
+        /// <para>Format: CCYYMMDD</para>
+        /// </summary>
+        [XmlElement]
+        string TransactionDate { get; set; }
+        /// <summary>
+        /// <para>Time the batch was sent to the clearinghouse.</para>
+        /// <para>Format: HHMMSSDD</para>
+        /// </summary>
+        [XmlElement]
+        string TransactionTime { get; set; }
+        /// <summary>
+        /// <para>Guid of original request.</para>
+        /// </summary>
+        [XmlElement]
+        string TransactionGUID { get; set; }
+        /// <summary>
+        /// Primary key
+        /// </summary>
+        [XmlElement]
+        Guid BatchId { get; set; }
+        /// <summary>
+        /// XML of the object
+        /// </summary>
+        [XmlIgnore]
+        string XML { get; }
+    }
+}

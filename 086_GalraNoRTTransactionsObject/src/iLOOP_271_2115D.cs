@@ -1,0 +1,17 @@
+using System.Xml.Serialization;
+
+
+namespace GalraNo.RT.TransactionsObject
+{
+    /// <summary>
+    /// Contract for the 271 loop 2115D, which holds one III segment.
+    /// </summary>
+    public interface iLOOP_271_2115D
+    {
+        //data members
+        III III { get; set; }
+
+        //XML output
+        string XML { get; }
+    }
+}

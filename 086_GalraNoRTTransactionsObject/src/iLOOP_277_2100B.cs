@@ -1,0 +1,17 @@
+using System.Xml.Serialization;
+
+namespace GalraNo.RT.TransactionsObject
+{
+    /// <summary>
+    /// Contract for the 277 loop 2100B: a name and 2000C loops.
+    /// </summary>
+    public interface iLOOP_277_2100B
+    {
+        //data members
+        NM1 NM1 { get; set; }
+        X12Collection<LOOP_277_2000C> Loop_2000C { get; set; }
+
+        //XML output
+        string XML { get; }
+    }
+}

@@ -1,0 +1,14 @@
+namespace GalraNo.RT.TransactionsObject
+{
+    /// <summary>
+    /// Contract for a view referral response carrying functional and implementation
+    /// acknowledgments.
+    /// </summary>
+    public interface iViewReferralResponse
+    {
+        FunctionalAcknowledgment FunctionalAcknowledgment { get; set; }
+        ImplementationAcknowledgment ImplementationAcknowledgment { get; set; }
+        string XML { get; }
+        System.Guid TransactionGuid { get; set; }
+    }
+}

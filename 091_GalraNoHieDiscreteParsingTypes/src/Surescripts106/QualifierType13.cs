@@ -1,0 +1,41 @@
+using GalraNo.Hie.Discrete.Parsing.Utils;
+
+
+
+namespace GalraNo.Hie.Discrete.Parsing.Types.Surescripts106
+{
+	/// <summary>A representation of the XSD simpleType "QualifierType13".</summary>
+	class QualifierType13 : SchemaString
+	{
+		internal QualifierType13()
+			: base()
+		{
+		}
+
+		internal QualifierType13(string newValue)
+			: base(newValue)
+		{
+			Validate();
+		}
+
+		internal QualifierType13(SchemaString newValue)
+			: base(newValue)
+		{
+			Validate();
+		}
+
+        /// <summary>
+        /// Returns 1, as the whole code list is one pattern string.
+        /// </summary>
+        internal static int GetPatternCount() { return sPatternValues.Length; }
+        internal static string GetPatternValue(int index) { return sPatternValues[index]; }
+        internal void Validate()
+		{
+		}
+
+		/// <summary>
+		/// A two-way alternation; Validate does not enforce it.
+		/// </summary>
+		internal static string[] sPatternValues = { @"P|PRN" };
+	} // End of class QualifierType13.
+} // End of namespace.

@@ -1,0 +1,130 @@
+''' <summary>
+''' Numbering starts at 1, so an unset variable's default of 0 matches no source.
+''' </summary>
+Public Enum ActiveObjectSource
+    mmAOChartSource = 1
+    mmAOPatientSource = 2
+    mmAOApptSource = 3
+    mmAOAcctSource = 4
+    mmAOAcctSearchSource = 5
+    mmAOChargeSource = 6
+    mmAOPaymentSource = 7
+    mmAOApptLookupSource = 8
+    mmAOPeopleSource = 9
+    mmAOWaitlistSource = 10
+End Enum
+
+Public Enum ActiveObjectPopupMenuID
+    mmAOPopNoSelection = 0
+    mmAOPopGetActive = 100
+    mmAOPopGetPrev = 150
+    mmAOPopGetPrev1 = 151
+    ''' <summary>
+    ''' GetPrev1 to GetPrev5 equal mmAOPopGetPrev plus 1 to 5. For example, 153 is
+    ''' mmAOPopGetPrev + 3.
+    ''' </summary>
+    mmAOPopGetPrev2 = 152
+    mmAOPopGetPrev3 = 153
+    mmAOPopGetPrev4 = 154
+    mmAOPopGetPrev5 = 155
+    mmAOPopASLookup = 175
+    mmAOPopSetActive = 200
+    mmAOPopASViewChart = 225
+    mmAOPopASClear = 250
+
+    mmAONextMDEnroll = 275
+    mmAONextMDLock = 300
+    mmAONextMDUnlock = 325
+    MMAONextMDSendMessage = 350
+    mmAONextMDSendOnlineForm = 375
+    mmAONextMDImportOnlineForm = 400
+    mmAONextMDRevokeOnlineForm = 425
+End Enum
+
+''' <summary>
+''' Values follow declaration order from 0. Inserting a tab renumbers the tabs after it.
+''' </summary>
+Public Enum PersonTab
+    ngDemographicsTab
+    ngStatusTab
+    lanroVoDefinedTab
+    ngProviderTab
+    ngPrivacyTab
+    ngEmployerTab
+    ngRelationsTab
+    ngUDSTab
+    ngHistoryTab
+    ngExtTab
+
+End Enum
+
+Public Enum PersonErrorCodes
+    ngPersonUndefined
+    ngPersonDupeKey
+    ''' <summary>
+    ''' ngPersonNoErrors is 2, not 0. An unset variable holds 0, which is ngPersonUndefined, so
+    ''' check success against this member rather than against zero.
+    ''' </summary>
+    ngPersonNoErrors
+    ngPersonSyntaxError
+End Enum
+
+Public Enum EMPIReturnTypes
+
+    ''' <summary>
+    ''' Values are implicit and start at 0, so an unset variable reads as ngCancel.
+    ''' </summary>
+    ngCancel
+    ngMatch
+    ngNoMatch
+    ngIgnore
+
+End Enum
+
+''' <summary>
+''' Values follow declaration order from 0. Inserting a member shifts every later value.
+''' </summary>
+Public Enum SearchMode
+    ngSearchUndefined
+    ngSearchPersons
+    ngSearchPatients
+    ngSearchRelationship
+    ngSearchContact
+    ngSearchGuarantor
+    ngSearchEmployerGuar
+    ngSearchPersonEmployer
+    ngSearchChartDetails
+    ngSearchEncGuarantor
+    ngSearchEmployerEncGuar
+    ngSearchApptSched
+    ngSearchInsured
+    ngSearchEmployer
+    ngSearchNewPatient
+    ngSearchExternalMPI
+    ngSearchWaitlist
+    ngSearchPatientSync
+    ngSearchForcePatientUpdateFromEMPI
+    ngSearchCaseGuarantor
+    ngSearchHOH
+    ngLoadSupportRole
+
+End Enum
+Public Enum ViewByDefaultValues
+    ngViewByUndefined
+    ngViewByAllPatients
+    ngViewByReferredBy
+    ngViewByProvider
+    ngViewByProviderSpecialty
+    ngViewByAppointment
+    ngViewByProviderAppointment
+    ngViewByAppointmentsExpected
+    ngViewByPreferredProvider
+    ngViewByPrimaryCareProvider
+    ngViewByDefaultLocation
+End Enum
+Public Enum EmployerSearchMode
+    ngEmployerSearchUndefined
+    ngEmployerSearchLookup
+    ngEmployerSearchChartGuar
+    ngEmployerSearchEncGuar
+End Enum

@@ -1,0 +1,60 @@
+Partial Class frmAMPerson
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
+#Region "Windows Form Designer generated code "
+	Public WithEvents chkEnterpriseChart As System.Windows.Forms.CheckBox
+	Friend WithEvents ctlHelpPrivacy As GalraNo.Epm.Components.UI.NGEPMHelp
+	Friend WithEvents ctlHelpUDS As GalraNo.Epm.Components.UI.NGEPMHelp
+	Friend WithEvents chkConsentToTreat As System.Windows.Forms.CheckBox
+	Public WithEvents _cboUDS_5 As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents _cboUDS_6 As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents _lblUD_21 As System.Windows.Forms.Label
+	Public WithEvents _lblUD_22 As System.Windows.Forms.Label
+	Public WithEvents _cboUDS_7 As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents _lblUD_23 As System.Windows.Forms.Label
+	Public WithEvents _cboUDS_8 As GalraNo.Epm.Components.UI.MITAREXComboEx
+  Public WithEvents _cboUDS_9 As GalraNo.Epm.Components.UI.MITAREXComboEx
+  Public WithEvents _lblUD_24 As System.Windows.Forms.Label
+  Public WithEvents _lblUD_20 As System.Windows.Forms.Label
+  Public WithEvents lblCommCode As System.Windows.Forms.Label
+  Public WithEvents lblPovertyCatDesc As System.Windows.Forms.Label
+  Public WithEvents lblPovertyCat As System.Windows.Forms.Label
+  Public WithEvents lblPercentPovDesc As System.Windows.Forms.Label
+  Public WithEvents lblPercentPov As System.Windows.Forms.Label
+  Friend WithEvents lblHOHName As System.Windows.Forms.Label
+	Public WithEvents cmdHOH As GalraNo.Epm.Components.UI.MITAREXFpBtn
+	Friend WithEvents lblHOH As System.Windows.Forms.Label
+	Public WithEvents _cboUDS_11 As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents lblTribalClassification As System.Windows.Forms.Label
+	Public WithEvents _cboUDS_10 As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents lblIHSEligStatus As System.Windows.Forms.Label
+	Public WithEvents _cboUDS_12 As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents lblDecendancy As System.Windows.Forms.Label
+	Public WithEvents txtConsentToTreatDate As GalraNo.Epm.Components.UI.MITAREXDateCombo
+	Public WithEvents lblConsentToTreatDate As System.Windows.Forms.Label
+	Public WithEvents cboCommCode As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents txtIntWorkPhone As System.Windows.Forms.TextBox
+	Public WithEvents txtIntHomePhone As System.Windows.Forms.TextBox
+	Public WithEvents txtMothersMaidenName As System.Windows.Forms.TextBox
+	Public WithEvents _lblLabel_57 As System.Windows.Forms.Label
+	Public WithEvents cmdPrimaryDental As GalraNo.Epm.Components.UI.MITAREXFpBtn
+  Public WithEvents lblPDP As System.Windows.Forms.Label
+  Public WithEvents txtPDP As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+	Public WithEvents lstSearchDental As GalraNo.Epm.Components.ListBox.MITAREXListBox
+	Public WithEvents cboEthnicity As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents _lblLabel_58 As System.Windows.Forms.Label
+	Public WithEvents _cmdUD_13 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+	Public WithEvents _cmdUD_12 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+	Public WithEvents _cmdUD_11 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+	Public WithEvents _cmdUD_10 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+	Public WithEvents _txtSearchUD_13 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+	Public WithEvents _txtSearchUD_12 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+	Public WithEvents _txtSearchUD_11 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+	Public WithEvents _txtSearchUD_10 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+	Public WithEvents _lblUD_28 As System.Windows.Forms.Label
+	Public WithEvents _lblUD_27 As System.Windows.Forms.Label
+	Public WithEvents _lblUD_26 As System.Windows.Forms.Label
+	Public WithEvents _lblUD_25 As System.Windows.Forms.Label
+	Public WithEvents _txtContactComment_5 As System.Windows.Forms.TextBox
+	Public WithEvents _cmdContact_5 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+#End Region 
+End Class

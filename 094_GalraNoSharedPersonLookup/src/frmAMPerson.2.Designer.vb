@@ -1,0 +1,52 @@
+Partial Friend Class frmAMPerson
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+
+    Public WithEvents chkVet As CheckBox
+    Public WithEvents chkExpired As CheckBox
+    Public WithEvents cboRace As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboLang As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboReligion As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboChurch As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboMrtlStat As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboStudStat As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents txtExpDate As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents _cmdWhoWhen_2 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents txtPCP As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtIntZip As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _cboState_0 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _cboCountry_0 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _cboCounty_0 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _cboState_1 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _cboCountry_1 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _cboCounty_1 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _txtZip_1 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents cboContactPref As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _lblLabel_47 As Label
+    Public WithEvents _lblLabel_44 As Label
+    Public WithEvents _lblLabel_42 As Label
+    Public WithEvents _lblLabel_41 As Label
+    Public WithEvents _lblLabel_40 As Label
+    Public WithEvents _lblLabel_39 As Label
+    Public WithEvents _lblLabel_38 As Label
+    Public WithEvents _lblLabel_37 As Label
+    Public WithEvents _lblLabel_36 As Label
+    Public WithEvents _lblLabel_35 As Label
+    Public WithEvents _lblLabel_8 As Label
+    Public WithEvents _lblLabel_9 As Label
+    Public WithEvents _lblLabel_10 As Label
+    Public WithEvents _lblLabel_11 As Label
+    Public WithEvents _lblLabel_12 As Label
+    Public WithEvents _lblLabel_20 As Label
+    Public WithEvents _lblLabel_33 As Label
+    Public WithEvents _lblLabel_32 As Label
+    Public WithEvents _lblLabel_13 As Label
+    Public WithEvents _lblLabel_22 As Label
+    Public WithEvents _lblLabel_23 As Label
+    Public WithEvents _lblLabel_21 As Label
+    Public WithEvents _lblLabel_16 As Label
+    Public WithEvents _lblLabel_31 As Label
+    Public WithEvents _lblLabel_18 As Label
+    Public WithEvents _lblLabel_19 As Label
+    Public WithEvents _vsView_0 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents cboPatientStatus As GalraNo.Epm.Components.UI.MITAREXComboEx
+End Class

@@ -1,0 +1,65 @@
+Friend Partial Class frmAMPerson
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+#Region "Windows Form Designer generated code "
+    Public WithEvents cboStatusChngReason As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _cmdWhoWhen_0 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents lblPatientStatus As System.Windows.Forms.Label
+    Public WithEvents lblStatusChngReason As System.Windows.Forms.Label
+    Public WithEvents _vsView_1 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents _cmdUD_9 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdUD_8 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdUD_7 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdUD_6 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdUD_5 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdUD_4 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdUD_3 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdUD_2 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdUD_0 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdUD_1 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _txtSearchUD_9 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtSearchUD_8 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtSearchUD_7 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtSearchUD_6 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtSearchUD_5 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtSearchUD_4 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtSearchUD_3 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtSearchUD_2 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtSearchUD_1 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtSearchUD_0 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _cmdWhoWhen_1 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _lblUD_9 As System.Windows.Forms.Label
+    Public WithEvents _lblUD_8 As System.Windows.Forms.Label
+    Public WithEvents _lblUD_7 As System.Windows.Forms.Label
+    Public WithEvents _lblUD_6 As System.Windows.Forms.Label
+    Public WithEvents _lblUD_5 As System.Windows.Forms.Label
+    Public WithEvents _lblUD_4 As System.Windows.Forms.Label
+    Public WithEvents _lblUD_0 As System.Windows.Forms.Label
+    Public WithEvents _lblUD_1 As System.Windows.Forms.Label
+    Public WithEvents _lblUD_2 As System.Windows.Forms.Label
+    Public WithEvents _lblUD_3 As System.Windows.Forms.Label
+    Public WithEvents _vsView_2 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents lstPatProv As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Public WithEvents _cmdMenu_1 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _vsView_3 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents txtNoticeNotes As System.Windows.Forms.TextBox
+    Public WithEvents txtNoticeSent As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents txtNoticeReceived As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents cboNotice As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents lblNoticeNotes As System.Windows.Forms.Label
+    Public WithEvents lblNotice As System.Windows.Forms.Label
+    Public WithEvents lblNoticeReceived As System.Windows.Forms.Label
+    Public WithEvents lblNoticeSent As System.Windows.Forms.Label
+    Public WithEvents _vsView_4 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents lstRelations As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Public WithEvents _cmdMenu_2 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _vsView_6 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents lstFamilyInfo As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Public WithEvents _cmdMenu_5 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _fraUDS_1 As System.Windows.Forms.GroupBox
+    Public WithEvents lstSlidingFees As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Public WithEvents _cmdDemote_2 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdPromote_2 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdMenu_4 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _fraUDS_0 As System.Windows.Forms.GroupBox
+#End Region 
+End Class

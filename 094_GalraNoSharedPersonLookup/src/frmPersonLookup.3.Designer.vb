@@ -1,0 +1,50 @@
+Partial Class frmPersonLookup
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+
+    Public WithEvents cboSpecialty As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboExtType As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboRendering As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboSearchBy As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboEnrollStatus As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents txtDOBSecure As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents cboLocation As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _lblLabel_47 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_46 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_44 As System.Windows.Forms.Label
+	Public WithEvents lblSiteID As System.Windows.Forms.Label
+	Public WithEvents _imgKey_1 As System.Windows.Forms.PictureBox
+    Public WithEvents _imgKey_0 As System.Windows.Forms.PictureBox
+    Public WithEvents _lblLabel_28 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_27 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_18 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_16 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_14 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_13 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_12 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_11 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_10 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_9 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_8 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_29 As System.Windows.Forms.Label
+	Public WithEvents _imgBolt_3 As System.Windows.Forms.PictureBox
+    Public WithEvents _lblLabel_7 As System.Windows.Forms.Label
+    Public WithEvents imgLookup As System.Windows.Forms.PictureBox
+    Public WithEvents _lblLabel_3 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_48 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_0 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_1 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_2 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_4 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_17 As System.Windows.Forms.Label
+    Public WithEvents _imgBolt_1 As System.Windows.Forms.PictureBox
+    Public WithEvents _imgBolt_0 As System.Windows.Forms.PictureBox
+    Public WithEvents _imgBolt_2 As System.Windows.Forms.PictureBox
+    Public WithEvents _lblLabel_6 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_5 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_25 As System.Windows.Forms.Label
+    Public WithEvents fraSearch As System.Windows.Forms.GroupBox
+    Public WithEvents imgBolt As Microsoft.VisualBasic.Compatibility.VB6.PictureBoxArray
+    Public WithEvents imgKey As Microsoft.VisualBasic.Compatibility.VB6.PictureBoxArray
+    Public WithEvents lblLabel As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+    Public WithEvents optOrders As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+End Class

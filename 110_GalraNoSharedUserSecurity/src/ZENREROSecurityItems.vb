@@ -1,0 +1,30 @@
+Imports System.Collections.Generic
+''' <summary>
+''' Security items keyed by "S" plus the permission position.
+''' </summary>
+Public Class ZENREROSecurityItems
+    Inherits Dictionary(Of String, ZENREROSecurityItem)
+
+    Public Function IsOperation(ByVal iPermPos As Integer) As Boolean
+        Dim bIsOperation As Boolean
+        Dim oTempItem As ZENREROSecurityItem
+        Dim sKey As String = String.Empty
+        oTempItem = Nothing
+        bIsOperation = False
+
+        ' Position 12 gives key "S12"; a missing key or a Nothing entry yields False.
+        sKey = "S" & iPermPos
+        If Me.ContainsKey(sKey) Then
+            oTempItem = Me(sKey)
+            If oTempItem IsNot Nothing Then
+                If oTempItem.OperationMode = ZENREROSecurityItem.OperationModeType.BOOLEAN_OPERATION Then
+                    bIsOperation = True
+                End If
+            End If
+            oTempItem = Nothing
+        End If
+        Return bIsOperation
+    End Function
+
+
+End Class

@@ -1,0 +1,14 @@
+Option Strict On
+Option Explicit On
+''' <summary>
+''' Value 4 is not defined; the numbering skips from 3 to 5.
+''' </summary>
+Public Enum SystemTransactionTypeConstants
+    mmSystemTransNone = 0
+    mmSystemTransVoid = 1
+    mmSystemTransAutoAdj = 2
+    mmSystemTransBadDebt = 3
+    mmSystemTransUnappTransfer = 5
+    mmSystemTransUnappUsage = 6
+    mmSystemTransUnappCCcreditOffset = 7
+End Enum

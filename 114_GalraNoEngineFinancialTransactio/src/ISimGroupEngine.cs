@@ -1,0 +1,33 @@
+namespace GalraNo.Engine.FinancialTransaction
+{
+    using System;
+    using System.Collections.Generic;
+    using System.ServiceModel;
+    using GalraNo.Contract.FinancialTransaction;
+   
+    
+    
+    [ServiceContract(Namespace="http://services.example")]
+    public interface ISimGroupEngine
+    {
+        
+        [OperationContract()]
+        bool SimGroupLocationPayerExists(System.Guid simLibraryId, string simGroupName);
+        
+        /// <summary>
+        /// There are three overloads of this operation; WCF requires unique operation names before
+        /// they can all be hosted.
+        /// </summary>
+        [OperationContract()]
+        System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.SimGroupMemberData> GetSimGroupMembers(System.Guid simLibraryId, string simGroupName, System.Guid payerId, System.Guid locationId);
+        
+        [OperationContract()]
+        System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.SimGroupMemberData> GetSimGroupMembers(System.Guid simLibraryId, string simGroupName);
+        
+        [OperationContract()]
+        System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.SimGroupMemberData> GetSimGroupMembers(string simGroupName);
+        
+        [OperationContract()]
+        string GetSimGroupDescription(System.Guid simLibraryId, string simGroupName);
+    }
+}

@@ -1,0 +1,6 @@
+namespace App.Metadata
+{
+	internal partial class MetadataFormatTables
+	{
+	}
+}

@@ -1,0 +1,31 @@
+namespace ColorConversion
+{
+    /// <summary>
+    /// 16-bit samples, rescaled to 8 bits as unsigned values.
+    /// </summary>
+    internal class Channels16PixelConverter : CompositePixelConverter
+    {
+        private short[] pixels;
+
+        public Channels16PixelConverter(global::App.Metadata.ArrayDIB dib, global::ImageGear.Core.ImGearLUT LUT, global::ImageGear.Core.ImGearMultichannelLUT ContrastLUT, global::ImageGear.Core.IImGearRGBQuad background, global::ImageGear.Core.ImGearDisplayChannels dispChannels) : base(dib, LUT, ContrastLUT, background, dispChannels)
+        {
+            this.pixels = (short[]) dib.Pixels;
+        }
+
+        protected override void RetrievePixel(int offset)
+        {
+            for (int i = 0; i < this.ChannelCount; i++)
+            {
+                if (this.Lut == null)
+                {
+                    // The ushort cast keeps values above 32767 from being read as negative.
+                    this.pixelBuffer[i] = base.ClampToByte((uint) (((0xff * ((ushort) this.pixels[offset++])) + this.channelOffsets[i]) / this.channelScales[i]));
+                }
+                else
+                {
+                    this.pixelBuffer[i] = (byte) this.Lut[this.pixels[offset++]];
+                }
+            }
+        }
+    }
+}

@@ -1,0 +1,6 @@
+namespace ColorConversion {
+    //\cond Internal
+    internal class ScalerImpl : ScalerBase {
+    }
+    //\endcond
+}

@@ -1,0 +1,20 @@
+namespace ImageGear.Formats.TIF;
+
+/// <summary>
+/// Backed by short. The value 7 is skipped, and CFA and YUV are negative because their codes sit
+/// above the short range.
+/// </summary>
+public enum ImGearPhotoInterpretations : short
+{
+	WHITEZERO,
+	BLACKZERO,
+	RGB,
+	PALETTE,
+	TRANSPARENCY,
+	CMYK,
+	YCBCR,
+	CIELAB = 8,
+	ICC_CIELAB,
+	CFA = -32733,
+	YUV = -30644
+}

@@ -1,0 +1,10 @@
+namespace ImageGear.Processing;
+
+/// <summary>
+/// Values count up from zero.
+/// </summary>
+public enum ImGearBrushType
+{
+	Points,
+	Sticker
+}

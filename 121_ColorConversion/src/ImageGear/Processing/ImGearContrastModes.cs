@@ -1,0 +1,11 @@
+namespace ImageGear.Processing;
+
+/// <summary>
+/// Values count up from zero.
+/// </summary>
+public enum ImGearContrastModes
+{
+	PALETTE,
+	PIXEL,
+	AUTO
+}

@@ -1,0 +1,50 @@
+Partial Class frmReportHeadFoot
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
+	
+	Public WithEvents txtFooterFreeForm As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents cboFooterDate As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboFooterPage As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboFooterDateTime As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents fraFooter As System.Windows.Forms.GroupBox
+    Public WithEvents cboHeaderDate As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _chkHeader_6 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkHeader_5 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkHeader_7 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkHeader_4 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkHeader_3 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkHeader_2 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkHeader_1 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkHeader_0 As System.Windows.Forms.CheckBox
+    Public WithEvents _optHeaderLeft_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderCenter_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderRight_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _pnlHeaderOptions_0 As System.Windows.Forms.Panel
+    Public WithEvents _optHeaderRight_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderCenter_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderLeft_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _pnlHeaderOptions_1 As System.Windows.Forms.Panel
+    Public WithEvents _optHeaderRight_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderCenter_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderLeft_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _pnlHeaderOptions_2 As System.Windows.Forms.Panel
+    Public WithEvents _optHeaderRight_3 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderCenter_3 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderLeft_3 As System.Windows.Forms.RadioButton
+    Public WithEvents _pnlHeaderOptions_3 As System.Windows.Forms.Panel
+    Public WithEvents _optHeaderRight_4 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderCenter_4 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderLeft_4 As System.Windows.Forms.RadioButton
+    Public WithEvents _pnlHeaderOptions_4 As System.Windows.Forms.Panel
+    Public WithEvents _optHeaderLeft_5 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderCenter_5 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderRight_5 As System.Windows.Forms.RadioButton
+    Public WithEvents _pnlHeaderOptions_5 As System.Windows.Forms.Panel
+    Public WithEvents _optHeaderRight_6 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderCenter_6 As System.Windows.Forms.RadioButton
+    Public WithEvents _optHeaderLeft_6 As System.Windows.Forms.RadioButton
+    Public WithEvents _pnlHeaderOptions_6 As System.Windows.Forms.Panel
+    Public WithEvents txtHeaderSubtitle As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtHeaderReport As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtHeaderMain As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents cboHeaderPage As GalraNo.Epm.Components.UI.MITAREXComboEx
+End Class

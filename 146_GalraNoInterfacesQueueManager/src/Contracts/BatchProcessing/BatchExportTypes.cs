@@ -1,0 +1,9 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.BatchProcessing
+{
+    public enum BatchExportTypes
+    {
+        Enterprise,
+        Practice,
+        Provider
+    }
+}

@@ -1,0 +1,7 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.BatchProcessing.ClinicalSummary
+{
+    public interface IClinicalSummaryBL
+    {
+        CreateNewBatchResult CreateNewClinicalSummary();
+    }
+}

@@ -1,0 +1,10 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.BatchProcessing
+{
+    public enum CreateStatus
+    {
+        Created,
+        Error,
+        Cancelled,
+        ZeroPatients
+    }
+}

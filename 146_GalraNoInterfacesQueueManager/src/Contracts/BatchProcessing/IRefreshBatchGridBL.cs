@@ -1,0 +1,7 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.BatchProcessing
+{
+    public interface IRefreshBatchGridBL
+    {
+        void RefreshBatches();
+    }
+}

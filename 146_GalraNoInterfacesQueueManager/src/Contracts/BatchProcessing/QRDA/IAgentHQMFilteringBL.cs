@@ -1,0 +1,7 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.BatchProcessing.QRDA
+{
+    public interface IAgentHQMFilteringBL
+    {
+        bool ShouldUseHQMFiltering(string agentName);
+    }
+}

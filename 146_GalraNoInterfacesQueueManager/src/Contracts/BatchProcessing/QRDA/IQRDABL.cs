@@ -1,0 +1,7 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.BatchProcessing.QRDA
+{
+    public interface IQRDABL
+    {
+        CreateNewBatchResult CreateNewQRDA();
+    }
+}

@@ -1,0 +1,9 @@
+using System.Collections.Generic;
+
+namespace GalraNo.Interfaces.QueueManager.Contracts.BusinessLogic
+{
+    public interface IDeleteBusinessLogic
+    {
+        void Delete(List<string> queueIdList);
+    }
+}

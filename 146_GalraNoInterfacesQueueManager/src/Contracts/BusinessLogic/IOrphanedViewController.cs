@@ -1,0 +1,9 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.BusinessLogic
+{
+    public interface IOrphanedViewController
+    {
+        void Initialize();
+        OrphanActionResult ClaimOwnerShip();
+        void Refresh();
+    }
+}

@@ -1,0 +1,7 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.BusinessLogic
+{
+    public interface IRefreshBusinessLogic
+    {
+        void Refresh();
+    }
+}

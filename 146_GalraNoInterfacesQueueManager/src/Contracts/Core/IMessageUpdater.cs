@@ -1,0 +1,9 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.Core
+{
+    public interface IMessageUpdater
+    {
+        IErrorReporter ErrorReporter {get; set;}
+        
+        void UpdateMessage(IMessage message);
+    }
+}

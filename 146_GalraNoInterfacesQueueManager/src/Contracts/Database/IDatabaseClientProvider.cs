@@ -1,0 +1,9 @@
+using GalraNo.Data;
+
+namespace GalraNo.Interfaces.QueueManager.Contracts.Database
+{
+    public interface IDatabaseClientProvider
+    {
+        DatabaseClient CreateDatabaseClient();
+    }
+}

@@ -1,0 +1,9 @@
+using System;
+
+namespace GalraNo.Interfaces.QueueManager.Contracts.Database
+{
+	public interface IEMRVersionRepository
+	{
+        Version GetEMRVersion();
+    }
+}

@@ -1,0 +1,10 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.Permissions
+{
+    /// <summary>
+    /// NoSelection is distinct from Error: nothing was picked, so nothing was changed.
+    /// </summary>
+    public enum ChangePracticeStatus
+    {
+        NoSelection, Success, Error
+    }
+}

@@ -1,0 +1,10 @@
+namespace GalraNo.Interfaces.QueueManager.Contracts.UI.Matching
+{
+    public interface ILocationInput
+    {
+        /// <summary>
+        /// Opens the location picker and returns what the user chose.
+        /// </summary>
+        LocationInputResult GetLocationInput();
+    }
+}

@@ -1,0 +1,7 @@
+public enum LabDemographicsConflictAction
+{
+    NoConflict,
+    Cancel,
+    MatchPerson,
+    MatchLabOrder
+}

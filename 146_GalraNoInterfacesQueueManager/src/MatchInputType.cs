@@ -1,0 +1,7 @@
+public enum MatchInputType
+{
+    None,
+    Matched,
+    Cancelled,
+    Error
+}

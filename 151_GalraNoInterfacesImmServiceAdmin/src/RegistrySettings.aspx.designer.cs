@@ -1,0 +1,86 @@
+using System.Web.UI.WebControls;
+
+namespace GalraNo.Interfaces.ImmServiceAdmin
+{
+    public partial class RegistrySettings1
+    {
+        protected Button btnAdd;
+        protected Button btnDelete;
+        protected Button btnCancel;
+        protected Button btnSave;
+        protected Label lblConfigurationPageTitle;
+        protected ValidationSummary RegistryInputValidationSummary;
+        protected Label Label1;
+        protected TextBox txtHL7VersionId;
+        protected RequiredFieldValidator hL7VersionIdValidator;
+        protected Label Label2;
+        protected TextBox txtSendingApplicationName;
+        protected Label Label3;
+        protected TextBox txtSendingFacilityName;
+        protected Label Label4;
+        protected TextBox txtReceivingApplicationName;
+        protected Label Label5;
+        protected TextBox txtReceivingFacilityName;
+        protected Label Label6;
+        protected RadioButton rbnDebugging;
+        protected RadioButton rbnProduction;
+        protected RadioButton rbnTesting;
+        protected Label Label7;
+        protected TextBox txtMaxNumberOfRecords;
+        protected RequiredFieldValidator maxNumberOfRecordsValidator;
+        protected Label Label8;
+        protected DropDownList ddlRecordType;
+        protected Label Label9;
+        protected TextBox txtRecordsTypeDesc;
+        protected Label Label10;
+        protected TextBox txtDepartmentDataCode;
+        protected Label Label11;
+        protected TextBox txtDepartmentTobeQuerried;
+        protected RequiredFieldValidator departmentTobeQuerriedValidator;
+        protected Label Label12;
+        protected TextBox txtPatientIdType;
+        protected Label Label13;
+        protected RadioButton rbXrefProviderId;
+        protected RadioButton rbUpinProviderId;
+        protected RadioButton rbNpiProviderId;
+        protected RadioButton rbGalraNoProviderIdType;
+        protected Label Label14;
+        protected RadioButton rbXrefLocationId;
+        protected RadioButton rbGalraNoLocationId;
+        protected Label Label15;
+        protected RadioButton rbXrefEncounterId;
+        protected RadioButton rbEncounterNumber;
+        protected RadioButton rbGalraNoEncounterId;
+        protected Label Label16;
+        protected RadioButton rbTransportWebService;
+        protected RadioButton rbTransportHTTP;
+        protected Label Label17;
+        protected TextBox txtUrl;
+        protected Label Label18;
+        protected TextBox txtIdentityKey;
+        protected Label Label19;
+        protected RadioButton rbHttpVersion11;
+        protected RadioButton rbHttpVersion10;
+        protected Label Label20;
+        protected RadioButton rbHttpProtocolTLS;
+        protected RadioButton rbHttpProtocolSsl3;
+        protected Label Label21;
+        protected GridView grvUserIdPwdList;
+        protected LinkButton lnkBtnAdd;
+        protected LinkButton lnkBtnEdit;
+        protected LinkButton lnkBtnDelete;
+        protected Panel pnlAddLoginInfo;
+        protected ValidationSummary RegisterUserValidationSummary;
+        protected Label LocationLabel;
+        protected DropDownList ddlLocation;
+        protected RequiredFieldValidator LocationRequired;
+        protected Label UserNameLabel;
+        protected TextBox txtUserName;
+        protected RequiredFieldValidator UserNameRequired;
+        protected Label PasswordLabel;
+        protected TextBox txtPassword;
+        protected RequiredFieldValidator PasswordRequired;
+        protected Button btnCreateUser;
+        protected Button btnCancelAdd;
+    }
+}

@@ -1,0 +1,83 @@
+''' <summary>
+''' Plain settings holder with no validation; no property sets another, so callers must set the
+''' filter switch, index, value and not-exist flag separately.
+''' </summary>
+Public Class BelraVo
+  ''' <summary>
+  ''' Starts empty rather than Nothing, but the setter accepts Nothing.
+  ''' </summary>
+  Private msTempTblName As String = String.Empty
+  Private myTempTblType As Byte
+  Private mbTempTblAll As Boolean
+  Private mbTempTblFilter As Boolean
+  ''' <summary>
+  ''' Defaults to 0, the same as a set 0, so check TempTblFilter first.
+  ''' </summary>
+  Private miTempTblFilterIndex As Short
+  Private msTempTblFilterVal As String = String.Empty
+  Private mbTempTblFilterNotExist As Boolean
+
+  Public Property TempTblFilterIndex() As Short
+    Get
+      TempTblFilterIndex = miTempTblFilterIndex
+    End Get
+    Set(ByVal Value As Short)
+      miTempTblFilterIndex = Value
+    End Set
+  End Property
+
+  Public Property TempTblFilter() As Boolean
+    Get
+      TempTblFilter = mbTempTblFilter
+    End Get
+    Set(ByVal Value As Boolean)
+      mbTempTblFilter = Value
+    End Set
+  End Property
+
+  Public Property TempTblFilterNotExist() As Boolean
+    Get
+      Return mbTempTblFilterNotExist
+    End Get
+    Set(ByVal Value As Boolean)
+      mbTempTblFilterNotExist = Value
+    End Set
+  End Property
+
+  Public Property TempTblFilterVal() As String
+    Get
+      TempTblFilterVal = msTempTblFilterVal
+    End Get
+    Set(ByVal Value As String)
+      msTempTblFilterVal = Value
+    End Set
+  End Property
+
+  Public Property TempTblName() As String
+    Get
+      TempTblName = msTempTblName
+    End Get
+    Set(ByVal Value As String)
+      msTempTblName = Value
+    End Set
+  End Property
+
+  Public Property TempTblType() As Byte
+    Get
+      TempTblType = myTempTblType
+    End Get
+    Set(ByVal Value As Byte)
+      myTempTblType = Value
+    End Set
+  End Property
+
+  Public Property TempTblAll() As Boolean
+    Get
+      TempTblAll = mbTempTblAll
+    End Get
+    Set(ByVal Value As Boolean)
+      mbTempTblAll = Value
+    End Set
+  End Property
+
+End Class

@@ -1,0 +1,186 @@
+Option Strict Off
+Option Explicit On
+
+'Can be used by transaction component to verify valid parameter types
+Public Enum ParmDirection
+    ''' <summary>
+    ''' Values are distinct powers of two, so each direction has its own bit. No member is 0, so
+    ''' an unassigned ParmDirection matches no named direction.
+    ''' </summary>
+    ngParmDirectionInput = 1
+    ngParmDirectionInputOutput = 2
+    ngParmDirectionOutput = 4
+End Enum
+Public Enum ParmType
+    ''' <summary>
+    ''' String is 0, so a ParmType left at its default value equals ngParmTypeString.
+    ''' </summary>
+    ngParmTypeString = 0
+    ngParmTypeNumber = 1
+    ngParmTypeNull = 2
+    ngParmTypeIgnoreStringColumn = 3
+    ngParmTypeIgnoreNumberColumn = 4
+End Enum
+
+
+'The following is an Enumeration listing all of the possible formats passed when using
+'the MMLoadSingle Function.  These are to be added to as additional data formatting
+'needs arise within the view.
+'NOTE: ORIGINALLY SHOULD NOT BE DUPLICATE VALUES
+Public Enum TransTypeFormat
+    ''' <summary>
+    ''' Text is 0, so a format left unassigned equals mmFormatText. The numbers 3, 71 and 72 are
+    ''' not assigned to any member.
+    ''' </summary>
+    mmFormatText = 0
+    mmFormatColorCell = 1
+    mmFormatDate = 2
+    MMFormatDateTime = 4
+    mmFormatPhone = 5
+    mmFormatFullNameLFM = 6
+    mmFormatSSNUM = 7
+    mmFormatAgeYearsMonths = 8
+    mmFormatInt = 9
+    mmFormatFloat = 10
+    mmFormatMoney = 11
+    mmFormatPhoneWExt = 12
+    mmFormatDateChar8 = 13
+    mmFormatTimeChar4 = 14
+    mmFormatDateChar8_2 = 15
+    mmFormatFullName = 16
+    mmFormatLastFirstName = 17
+    mmFormatFullAddress = 18
+    mmFormatZip9 = 19
+    mmFormatZipInternational = 20
+    mmFormatStateCityZip = 21
+    mmFormatCountyCountry = 22
+    mmFormatVisible = 23
+    mmFormatAge = 24
+    mmFormatDateTimeTime = 25
+    mmFormatDrFirstLastName = 26
+    mmFormatDateTimeDate = 27
+    mmFormatColor = 28
+    mmFormatYesNo = 29
+    mmFormatIfText = 30
+    mmFormatColHeading = 31
+    mmFormatTimeStamp = 32
+    mmFormatTimeStamp2 = 33
+    mmFormatDateChar8DD = 34
+    mmFormatDateChar8MM = 35
+    mmFormatDateChar8YY = 36
+    mmFormatDollars = 37
+    mmFormatCents = 38
+    mmFormatDateTimeMMDDYY = 39
+    mmFormatPayerLastFirst = 40
+    mmFormatNEIC = 41
+    mmFormatDateTimeDateTime = 42
+    mmFormatDateTimeDateTime2 = 43
+    mmFormatIsNullN = 44
+    mmFormatNotYBlank = 45
+    mmFormatDateTimeDate2 = 46
+    mmFormatShowZero = 47
+    mmFormatAddress1Address2 = 48
+    mmFormatCombine2 = 49
+    mmFormatVisitDate = 50
+    mmFormatNoQuotes = 51
+    ''' <summary>
+    ''' mmFormatBinary and mmFormatNoQuotes both equal 51. A comparison or Select Case on the
+    ''' value cannot tell them apart, and converting 51 back to a name yields only one of them.
+    ''' </summary>
+    mmFormatBinary = 51
+    mmFormatBinaryDirect = 52
+    mmFormatLongText = 53
+    mmFormatCounter = 54
+    mmFormatCounterPrint = 55
+    mmFormatCounterClaim = 56
+    mmFormatCounterClaimPrint = 57
+    mmFormatCounterHIN = 58
+    mmFormatMoneyNullToZero = 59
+    mmFormatDateTimeDateTimeSS = 60
+    mmFormatDateTimeDateTime2SS = 61
+    mmFormatCountry = 62
+    mmFormatFullAddressCountry = 63
+    mmFormatCityStateZipCountry = 64
+    mmFormatIsNullNY = 65
+    mmFormatMoneyNoDollarSign = 66
+    mmFormatNullToZero = 67 'Added for null values to zeroes
+    mmFormatSIMModifiers = 68 'Added for Modifiers to accept muliptle values
+    mmFormatNoTrim = 69 '' Added to remove trim for description (UB04)
+    mmFormatMoneyNoNeg = 70 'Added for removing the Negative from the Money Values
+    mmFormatMinutesToTime = 73
+    mmFormatLeadingZerosMedRec = 74 ' Self-explanatory
+    mmFormatZipCountry = 75
+    mmFormatZipCanada = 76
+    'Added for the listview params (Task KLC-694)
+    mmFormatStateCityZipOriginal = 77
+    mmFormatZip9Original = 78
+    mmFormatDateChar6 = 79
+    mmFormatMoneyDollars2SpacesCents = 80
+    mmFormatDecrypt = 81
+    mmFormatBlanktoNull = 82
+    mmFormatDateTimeTimeHHMM = 83
+    mmFormatBarcode = 84 'TFS# 20820
+    mmFormatDateTimeMMDDYY_6 = 85 'JIRA 2336
+    mmFormatCounterGrpCtlNbr = 86
+    mmFormatMedRecNbr = 87
+    mmFormatIPAddress = 88
+    mmFormatOracleToDate12H = 89 ' Used for LM-104
+    mmFormatOracleToDate24H = 90 ' Used for LM-104
+    mmFormatMoneyNullToBlank = 91
+    'MM-1342
+    mmFormatMoneyExtra = 92
+    mmFormatFirstLastName = 93
+    mmFormatClob = 94 ' MM-5519: Support very large strings (for note description)
+    mmFormatOracleToDateOnly = 95
+    mmFormatOracleToDateTS = 96 ' MM-5771: ListView_KeepSameTimestamps
+    'MM-9461
+    mmFormatL4SSNUM = 97
+    '--------------------------------------------------------------------------------------------
+    '--- The following are constant bases, and should always be the last value in the enumeration
+    '--- If required, add a new value to above
+    mmFormatBinaryKeepInCache = 1000
+    ''' <summary>
+    ''' From here the values are multiples of 1000, above every ordinary format number. Ordinary
+    ''' formats must stay below 1000 so they do not collide with these.
+    ''' mmFormatBinaryKeepInCache, mmFormatUniqueIdentifier and mmFormatClipText all equal 1000
+    ''' and cannot be told apart by value.
+    ''' </summary>
+    mmFormatUniqueIdentifier = 1000
+    mmFormatClipText = 1000
+    mmFormatUpperCase = 2000
+    mmFormatLowerCase = 3000
+    mmFormatBlanktoNullComposite = 4000
+    mmFormatNoDeselect = 10000
+    ''' <summary>
+    ''' Ordinary numbering continues here despite the note above. The highest ordinary value is
+    ''' 113, so the next new format would be 114.
+    ''' </summary>
+    mmFormatFloatNoTrailingZeros = 98
+    mmFormatAgeWithToddlerMonths = 99
+    mmFormatDateChar8WithDOW = 100
+    'MM-11904
+    mmFormatDateTimeDateTimeTZ = 101
+    mmFormatDateTimeDateTime2TZ = 102
+    mmFormatDateTimeTimeTZ = 103
+    mmFormatDateTimeDateTimeSSTZ = 104
+    mmFormatDateTimeDateTime2SSTZ = 105
+    mmFormatTimeChar4TZ = 106
+    mmFormatAgeInYearsUnformatted = 107
+    mmFormatDateTimeShortDateTimeTZ = 108
+    mmFormatDateTimeShortDateTZ = 109
+    mmFormatPhoneExtOnly = 110
+    mmFormatDateChar8_3 = 111
+    mmFormatDateTimeShortDateMMDDYYTZ = 112
+    mmformatTimeHHMMtohhmmtt = 113
+End Enum
+
+'Sets the type of signature format that is to be used.
+Public Enum SignatureFormat
+    ''' <summary>
+    ''' mmSigNone is 0, so a default SignatureFormat means no signature. Partial and full use
+    ''' negative values.
+    ''' </summary>
+    mmSigPartial = -1
+    mmSigFull = -2
+    mmSigNone = 0
+End Enum

@@ -1,0 +1,74 @@
+Partial Class frmReportFilter
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+#Region "Windows Form Designer generated code "
+
+    Public WithEvents _optProbAnd_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optProbOr_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _chkProbHad_0 As System.Windows.Forms.CheckBox
+    Public WithEvents _cboProbBeforeAfter_0 As System.Windows.Forms.ComboBox
+    Public WithEvents _optProblemsExclude_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optProblemsInclude_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _cmdProbClear_0 As System.Windows.Forms.Button
+    Public WithEvents _cboProblems_0 As System.Windows.Forms.ListBox
+    Public WithEvents _cmdProblemsSearch_0 As System.Windows.Forms.Button
+    Public WithEvents _lblProbYearMonthDay_0 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents cmdProbRemoveSearch As System.Windows.Forms.Button
+    Public WithEvents cmdProbAddSearch As System.Windows.Forms.Button
+    Public WithEvents vscrProbSearch As System.Windows.Forms.VScrollBar
+    Public WithEvents txtProbResolvedDate As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents txtProbOnsetDate As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents lblProbResolvedBy As System.Windows.Forms.Label
+    Friend WithEvents cmdProbClearTab As System.Windows.Forms.Button
+    Public WithEvents cmdProbUserSearchClear As System.Windows.Forms.Button
+    Public WithEvents cboProbUserSearch As System.Windows.Forms.ComboBox
+    Public WithEvents cmdProbUserSearch As System.Windows.Forms.Button
+    Public WithEvents cboProbNumberFilter As System.Windows.Forms.ComboBox
+    Public WithEvents cboProbNumber As System.Windows.Forms.ComboBox
+    Public WithEvents lblProbNumber As System.Windows.Forms.Label
+    Public WithEvents lblACreateTimestampTo As System.Windows.Forms.Label
+    Public WithEvents txtACreateTimestamp As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents cboACreateTimestamp As System.Windows.Forms.ComboBox
+    Public WithEvents lblACreateTimestampFrom As System.Windows.Forms.Label
+    Public WithEvents lblACreateTimestamp As System.Windows.Forms.Label
+    Public WithEvents lblProbCreateTimestampFrom As System.Windows.Forms.Label
+    Public WithEvents lblProbCreateTimestampTo As System.Windows.Forms.Label
+    Public WithEvents txtProbCreateTimestamp As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents cboProbCreateTimestamp As System.Windows.Forms.ComboBox
+    Public WithEvents lblProbCreateTimestamp As System.Windows.Forms.Label
+    Public WithEvents txtDCreateTimestamp As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents lblDCreateTimestampFrom As System.Windows.Forms.Label
+    Public WithEvents lblDCreateTimestampTo As System.Windows.Forms.Label
+    Public WithEvents cboDCreateTimestamp As System.Windows.Forms.ComboBox
+    Public WithEvents lblDCreateTimestamp As System.Windows.Forms.Label
+    Public WithEvents lblPCreateTimestampTo As System.Windows.Forms.Label
+    Public WithEvents txtPCreateTimestamp As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents cboPCreateTimestamp As System.Windows.Forms.ComboBox
+    Public WithEvents lblPCreateTimestamp As System.Windows.Forms.Label
+    Public WithEvents lblPCreateTimestampFrom As System.Windows.Forms.Label
+    Public WithEvents txtMCreateTimestamp As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents lblMCreateTimestampFrom As System.Windows.Forms.Label
+    Public WithEvents lblMCreateTimestampTo As System.Windows.Forms.Label
+    Public WithEvents ComboBox1 As System.Windows.Forms.ComboBox
+    Public WithEvents lstTabs As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Friend WithEvents cboMCreateTimestamp As System.Windows.Forms.ComboBox
+    Friend WithEvents lblMDateTime As System.Windows.Forms.Label
+    Friend WithEvents cboLVaccineVerbalOrder As System.Windows.Forms.ComboBox
+    Friend WithEvents lbllVaccineVerbalOrder As System.Windows.Forms.Label
+    Friend WithEvents lblLImmMarkedAsError As System.Windows.Forms.Label
+    Friend WithEvents cboLImmMarkedAsError As System.Windows.Forms.ComboBox
+    Public WithEvents groupLImmUsers As System.Windows.Forms.GroupBox
+    Public WithEvents cmdLImmAdminByUserClear As System.Windows.Forms.Button
+    Public WithEvents cboLImmAdminByUser As System.Windows.Forms.ComboBox
+    Public WithEvents cmdLImmAdminByUser As System.Windows.Forms.Button
+    Public WithEvents txtLImmCompletionDate As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Friend WithEvents lblLImmCompletionDate As System.Windows.Forms.Label
+    Public WithEvents cboLImmCompletionDate As System.Windows.Forms.ComboBox
+    Friend WithEvents groupLImm As System.Windows.Forms.GroupBox
+    Public WithEvents lblLImmCompletionDayTo As System.Windows.Forms.Label
+    Public WithEvents lblLImmComletionDateFrom As System.Windows.Forms.Label
+    Friend WithEvents lblLOrderedElsewhere As System.Windows.Forms.Label
+    Friend WithEvents cboLOrderedElsewhere As System.Windows.Forms.ComboBox
+#End Region
+End Class

@@ -1,0 +1,64 @@
+Partial Friend Class frmReportFilter
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
+#Region "Windows Form Designer generated code "
+	Public WithEvents fraMSearchCode As Microsoft.VisualBasic.Compatibility.VB6.GroupBoxArray
+	Public WithEvents fraPANDOR As Microsoft.VisualBasic.Compatibility.VB6.GroupBoxArray
+	Public WithEvents fraProcedureSearchCode As Microsoft.VisualBasic.Compatibility.VB6.GroupBoxArray
+	Public WithEvents fraSearchCode As Microsoft.VisualBasic.Compatibility.VB6.GroupBoxArray
+	Public WithEvents fraTimeFrame As Microsoft.VisualBasic.Compatibility.VB6.GroupBoxArray
+	Public WithEvents lblA As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblActive As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblCustomField As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblD As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblDYearMonthDay As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblProbYearMonthDay As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblEntryFromTo As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblL As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblM As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblMYearMonthDay As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblP As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblPYearMonthDay As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblPSrvceDateTo As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblPSrvceDateFrom As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblDDateTo As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblDDateFrom As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblProbDateTo As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblProbDateFrom As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblMDateTo As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblMDateFrom As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblPatient As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblPr As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblT As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblTotals As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents lblYearMonthDay As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents linVerticalSep As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+	Public WithEvents optDAnd As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optProbAnd As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optDOr As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optProbOr As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optDiagnosisExclude As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optProblemsExclude As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optDiagnosisInclude As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optProblemsInclude As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optMAnd As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optMExclude As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optMInclude As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optMOr As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optPAcceptAssign As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optPAnd As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optPExclude As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optPInclude As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optPOr As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optPSuppressBilling As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents optReportType As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+	Public WithEvents picFrameSearch As Microsoft.VisualBasic.Compatibility.VB6.PanelArray
+	Public WithEvents picSearch As Microsoft.VisualBasic.Compatibility.VB6.PanelArray
+	Public WithEvents txtCustomBool As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxExArray
+	Public WithEvents txtCustomChar As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxExArray
+	Public WithEvents txtCustomDate As GalraNo.Epm.Components.UI.MITAREXDateComboArray
+	Public WithEvents txtCustomDateFrom As Microsoft.VisualBasic.Compatibility.VB6.TextBoxArray
+	Public WithEvents txtCustomDateTo As Microsoft.VisualBasic.Compatibility.VB6.TextBoxArray
+	Public WithEvents txtCustomDecimal As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxExArray
+	Public WithEvents txtCustomInt As GalraNo.Epm.Components.UI.MITAREXMaskedNumericBoxExArray
+#End Region
+End Class

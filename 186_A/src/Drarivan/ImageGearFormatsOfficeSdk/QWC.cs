@@ -1,0 +1,188 @@
+using DocumentFormat.OpenXml.Drawing;
+using DocumentFormat.OpenXml.Presentation;
+
+namespace Drarivan.ImageGearFormatsOfficeSdk
+{
+    /// <summary>
+    /// Builds a drawable frame for a presentation group shape, adding a child frame for each
+    /// supported child element.
+    /// </summary>
+    internal class QWC : HQC
+    {
+        private readonly DocumentFormat.OpenXml.Presentation.GroupShapeType groupShapeElement;
+
+        /// <summary>
+        /// Stays null until the group properties supply a transform, and is handed to every child
+        /// so children are placed through the group transform.
+        /// </summary>
+        private DTC transformInfo;
+
+        private QWC(DocumentFormat.OpenXml.Presentation.GroupShapeType groupShape,
+                    JYC pcs,
+                    DTC parentTransformInfo) : base(pcs, parentTransformInfo)
+        {
+            groupShapeElement = groupShape;
+        }
+
+        /// <summary>
+        /// True only when the group carries a placeholder marker; used to skip placeholder groups
+        /// while a layout is loading.
+        /// </summary>
+        public static bool NativeGroupProperties(DocumentFormat.OpenXml.Presentation.GroupShapeType groupShape)
+        {
+            if (groupShape.NonVisualGroupShapeProperties != null)
+            {
+                if (groupShape.NonVisualGroupShapeProperties.ApplicationNonVisualDrawingProperties != null)
+                {
+                    return groupShape.NonVisualGroupShapeProperties.ApplicationNonVisualDrawingProperties.PlaceholderShape != null;
+                }
+            }
+            return false;
+        }
+
+        /// <summary>
+        /// Entry point; the private constructor means frames are only built through this call.
+        /// </summary>
+        public static YUC NativeGroupFrame(DocumentFormat.OpenXml.Presentation.GroupShapeType groupShape, JYC pcs, DTC parentTransformInfo)
+        {
+            QWC ppcg = new QWC(groupShape, pcs, parentTransformInfo);
+
+            ppcg.NativeGroupFrame();
+
+            return ppcg.NativeFrame;
+        }
+
+        /// <summary>
+        /// Group properties are applied before the children because the children take
+        /// transformInfo, which that step sets.
+        /// </summary>
+        private void NativeGroupFrame()
+        {
+            string name;
+
+            if (groupShapeElement.NonVisualGroupShapeProperties != null &&
+                groupShapeElement.NonVisualGroupShapeProperties.NonVisualDrawingProperties != null)
+            {
+                name = groupShapeElement.NonVisualGroupShapeProperties.NonVisualDrawingProperties.Name;
+                if (!string.IsNullOrEmpty(name))
+                {
+                    NativeFrame.Name = name;
+                }
+            }
+
+            // Shape Properties
+
+            ShapeGroupProperties(groupShapeElement.GroupShapeProperties);
+
+            // Elements
+
+            foreach (DocumentFormat.OpenXml.OpenXmlElement element in groupShapeElement.Elements())
+            {
+                if (element is DocumentFormat.OpenXml.Presentation.Shape)
+                {
+                    // While a layout is loading, placeholder elements are skipped; otherwise every
+                    // element is added.
+                    if (!PCS.IsLayoutLoading || !WQC.NativeLayout((DocumentFormat.OpenXml.Presentation.Shape)element))
+                    {
+                        HQC pptn = WQC.NativeShapeFrame((DocumentFormat.OpenXml.Presentation.Shape)element,
+                                                                       PCS, transformInfo);
+
+                        // When the child has a layout frame, that frame is added before the shape
+                        // frame so it sits beneath it.
+                        if (pptn.Layout != null)                        
+                        {
+                            NativeFrame.AddParentFrame(pptn.Layout);
+                            NativeFrame.AddParentFrame(pptn.NativeFrame);
+                        }
+                        else
+                        {
+                            NativeFrame.AddParentFrame(pptn.NativeFrame);
+                        }
+                    }
+                }
+
+                else if (element is DocumentFormat.OpenXml.Presentation.GroupShape)
+                {
+                    if (!PCS.IsLayoutLoading || 
+                        !NativeGroupProperties((DocumentFormat.OpenXml.Presentation.GroupShape)element))
+                    {
+                        // Nested groups recurse with this group's transform as their parent
+                        // transform.
+                        YUC pptnf = NativeGroupFrame(
+                                                     element as DocumentFormat.OpenXml.Presentation.GroupShapeType,
+                                                     PCS,
+                                                     transformInfo
+                                                    );
+
+                        NativeFrame.AddParentFrame(pptnf);
+                    }
+                }
+
+                else if (element is DocumentFormat.OpenXml.Presentation.Picture)
+                {
+                    if (!PCS.IsLayoutLoading ||
+                        !IQC.NativeLayout((DocumentFormat.OpenXml.Presentation.Picture)element))
+                    {
+                        YUC pptno = IQC.NativeImageFrame((DocumentFormat.OpenXml.Presentation.Picture)element,
+                                                          PCS, transformInfo);
+                        NativeFrame.AddParentFrame(pptno);
+                    }
+                }
+
+                else if (element is DocumentFormat.OpenXml.Presentation.ConnectionShape)
+                {
+                    if (!PCS.IsLayoutLoading ||
+                        !CZC.NativeLayout((DocumentFormat.OpenXml.Presentation.ConnectionShape)element))
+                    {
+
+                        YUC pptnfc = CZC.NativeShapeFrame((DocumentFormat.OpenXml.Presentation.ConnectionShape)element,
+                                                           PCS, transformInfo);
+
+                        NativeFrame.AddParentFrame(pptnfc);
+                    }
+                }
+
+                else if (element is DocumentFormat.OpenXml.Presentation.GraphicFrame)
+                {
+                    if (!PCS.IsLayoutLoading || 
+                        !SUC.NativeLayout((DocumentFormat.OpenXml.Presentation.GraphicFrame)element))
+                    {
+                        YUC pptogf =
+                            SUC.NativeTableFrame(
+                                                  element as DocumentFormat.OpenXml.Presentation.GraphicFrame, PCS,
+                                                  transformInfo);
+                        NativeFrame.AddParentFrame(pptogf);
+                    }
+                }
+            }
+        }
+
+        /// <summary>
+        /// With no properties or no transform group the frame keeps its default bounding box and
+        /// children get a null transform.
+        /// </summary>
+        private void ShapeGroupProperties(DocumentFormat.OpenXml.Presentation.GroupShapeProperties groupShapeProperties)
+        {
+            if (groupShapeProperties == null)
+            {
+                return;
+            }
+            DocumentFormat.OpenXml.Drawing.TransformGroup transformGroup = groupShapeProperties.TransformGroup;
+
+            //Set transform values
+            if (transformGroup != null)
+            {
+                transformInfo = DTC.NativeTransformInfo(transformGroup);
+
+                // The location is set from the transform before the bounding box values are copied
+                // over.
+                NativeBoundingBoxLocation(transformInfo);
+
+                NativeFrame.BoundingBox.Height = transformInfo.BoundingBox.Height;
+                NativeFrame.BoundingBox.Width = transformInfo.BoundingBox.Width;
+                NativeFrame.BoundingBox.X = transformInfo.BoundingBox.X;
+                NativeFrame.BoundingBox.Y = transformInfo.BoundingBox.Y;
+            }
+        }
+    }
+}

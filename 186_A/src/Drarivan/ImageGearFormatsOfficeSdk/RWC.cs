@@ -1,0 +1,92 @@
+using DocumentFormat.OpenXml.Drawing;
+using System.Collections.Generic;
+using System.Windows.Media;
+
+namespace Drarivan.ImageGearFormatsOfficeSdk
+{
+    /// <summary>
+    /// Preset outline made of eight points joined into one closed path, with two adjustable values.
+    /// </summary>
+    internal class RWC : CNC
+    {
+        public RWC(YUC bindingElement, Transform shapeTransform,
+                    DocumentFormat.OpenXml.Drawing.AdjustValueList avLst,
+                    ZYC presentationTransform)
+            : base(bindingElement, shapeTransform, avLst, presentationTransform)
+        {
+        }
+
+        /// <summary>
+        /// Default adjust values, in thousandths of a percent as used by shape guides.
+        /// </summary>
+        protected override void SetDefinedFormulas()
+        {
+            Formula.SetFormula("adj1", "val 25000");
+            Formula.SetFormula("adj2", "val 11764");
+        }
+
+        protected override System.Collections.Generic.ICollection<SNC> NativePathList(
+            System.Collections.Generic.ICollection<TNC> pathList)
+        {
+            // Half the width and half the height; the other guides are fractions of hd2, for
+            // example 9018/10000 of hd2.
+            Formula.SetFormula("wd2", "*/ w 1 2");
+            Formula.SetFormula("hd2", "*/ h 1 2");
+            Formula.SetFormula("_x00034", "*/ hd2 9018 10000");
+            Formula.SetFormula("_x00031", "*/ hd2 4140 10000");
+            Formula.SetFormula("_x00032", "*/ hd2 5858 10000");
+            Formula.SetFormula("_x00033", "*/ hd2 7062 10000");
+            Formula.SetFormula("_x00035", "+- hd2 _x00032 _x00031");
+            Formula.SetFormula("_x00036", "+- hd2 _x00031 _x00033");
+            Formula.SetFormula("_x00037", "*/ wd2 adj1 30000");
+            Formula.SetFormula("_x00038", "*/ wd2 adj2 30000");
+            // Example: with w 300 and the default adj2 11764, wd2 is 150 and _x00038 is
+            // 150*11764/30000, about 58.8, so this is about 91.2.
+            Formula.SetFormula("_x0003Left", "wd2 - _x00038");
+            Formula.SetFormula("_x0003Right", "_x00038 + wd2");
+            Formula.SetFormula("_x0003Bottom", "hd2 + _x00031");
+
+            double Left = GetX("l");
+            double Right = GetX("r");
+            double Top = GetY("t");
+            double Bottom = GetY("b");
+            double _x00034X = GetX("_x00034");
+            double _x00035X = GetX("_x00035");
+            double _x00033Y = GetY("_x00033");
+            double _x00034Y = GetY("_x00034");
+            double _x00032Y = GetY("_x00032");
+            double _x00033X = GetX("_x00033");
+            double _x00036Y = GetY("_x00036");
+            double _x00031X = GetX("_x00031");
+
+            // Used to scale the binding element
+            BE.Left = BE.Top = Formula.GetValue("_x0003Left");
+            BE.Right = Width - Formula.GetValue("_x0003Right");
+            BE.Bottom = this.Height - Formula.GetValue("_x0003Bottom");
+
+            // Create the NativeControl
+            GVC nativeControl = GVC.CreateNativeControl(Shape.BindingElement, "CommandView_1");
+            nativeControl.IsClosed = true;
+
+            nativeControl.Begin();
+            nativeControl.MoveTo(_x00034X, Top, true);
+            nativeControl.LineTo(_x00035X, Top, true);
+            nativeControl.LineTo(Right, _x00033Y, true);
+            nativeControl.LineTo(Right, _x00032Y, true);
+            nativeControl.LineTo(_x00031X, Bottom, true);
+            nativeControl.LineTo(_x00033X, Bottom, true);
+            nativeControl.LineTo(Left, _x00036Y, true);
+            nativeControl.LineTo(Left, _x00034Y, true);
+            // The path is closed before End applies the shape transform.
+            bool scaleResult = nativeControl.End(ShapeTransform);
+            nativeControl.Complete();
+            nativeControl.Flush();
+
+            SNC path = new SNC(nativeControl, true, (DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm));
+
+            List<SNC> List = new List<SNC>(1);
+            List.Add(path);
+            return List;
+        }
+    }
+}

@@ -1,0 +1,95 @@
+using System.Collections.Generic;
+using System.Windows.Media;
+using DocumentFormat.OpenXml.Drawing;
+
+namespace Drarivan.ImageGearFormatsOfficeSdk
+{
+    /// <summary>
+    /// Preset outline drawn as one closed path of seven points, with two adjustable values.
+    /// </summary>
+    internal class SWC : CNC
+    {
+        public SWC(YUC bindingElement, Transform shapeTransform,
+                    DocumentFormat.OpenXml.Drawing.AdjustValueList avLst,
+                    ZYC presentationTransform)
+            : base(bindingElement, shapeTransform, avLst, presentationTransform)
+        {
+        }
+
+        /// <summary>
+        /// Both adjust values start at the same 11736 default.
+        /// </summary>
+        protected override void SetDefinedFormulas()
+        {
+            Formula.SetFormula("adj1",
+                               "val 11736");
+            Formula.SetFormula("adj2",
+                               "val 11736");
+        }
+
+        protected override System.Collections.Generic.ICollection<SNC> NativePathList(
+            System.Collections.Generic.ICollection<TNC> pathList)
+        {
+            Formula.SetFormula("wd3",
+                               "*/ w 1 3");
+            Formula.SetFormula("wd2",
+                               "*/ h 1 3");
+            Formula.SetFormula("hd2",
+                               "*/ hd3 4 10");
+            Formula.SetFormula("hd3",
+                               "*/ hd2 7062 10000");
+            // Example: with w 300, wd3 is 100 and the default adj2 gives 100*11736/45000, about
+            // 26.1.
+            Formula.SetFormula("_x00032RightDec",
+                               "*/ wd3 adj2 45000");
+            Formula.SetFormula("_x00031RightDec",
+                               "*/ wd3 adj1 45000");
+            Formula.SetFormula("_x00031BottomDec",
+                               "_x00032 + _x00033");
+            Formula.SetFormula("_x00032BottomDec",
+                               "_x00031 + _x00033");
+            Formula.SetFormula("Left",
+                               "(h - hd3)");
+            Formula.SetFormula("_x00033BottomDec",
+                               "_x0003Bottom + _x00031");
+
+            double Left = GetX("l");
+            double Right = GetX("r");
+            double Top = GetY("t");
+            double Bottom = GetY("b");
+            double _x00032RightDec = GetX("_x00032RightDec");
+            double _x00031BottomDec = GetY("_x00031BottomDec");
+            double _x00032BottomDec = GetY("_x00032BottomDec");
+            double _x00031Top = GetY("_x00031Top");
+
+            // Used to scale the binding element
+            BE.Left = Formula.GetValue("l");
+            BE.Top = Formula.GetValue("_x00031BottomDec");
+            BE.Right = Width - Formula.GetValue("_x00033BottomDec");
+            BE.Bottom = this.Height - Formula.GetValue("_x00032BottomDec");
+
+            // Create the NativeControl
+            GVC nativeControl = GVC.CreateNativeControl(Shape.BindingElement, "WaveBanner");
+            nativeControl.IsClosed = true;
+
+            nativeControl.Begin();
+            nativeControl.MoveTo(Left, _x00031BottomDec, true);
+            nativeControl.LineTo(_x00032RightDec, _x00031BottomDec, true);
+            nativeControl.LineTo(_x00032RightDec, Top, true);
+            nativeControl.LineTo(Right, _x00031Top, true);
+            nativeControl.LineTo(_x00032RightDec, Bottom, true);
+            nativeControl.LineTo(_x00032RightDec, _x00032BottomDec, true);
+            nativeControl.LineTo(Left, _x00032BottomDec, true);
+            bool scaleResult = nativeControl.End(ShapeTransform);
+            nativeControl.Complete();
+            nativeControl.Flush();
+
+            // This shape possesses only 1 path
+            SNC path = new SNC(nativeControl, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+
+            List<SNC> List = new List<SNC>(1);
+            List.Add(path);
+            return List;
+        }
+    }
+}

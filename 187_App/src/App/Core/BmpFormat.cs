@@ -1,0 +1,1279 @@
+using global::System;
+using global::System.IO;
+
+using global::ImageGear.Core;
+using global::ImageGear.Formats;
+
+using global::TiffCodecs;
+using global::c;
+
+namespace App.Core
+{
+
+/// <summary>
+/// Reads BMP image files. BMP images may be compressed or uncompressed.
+///
+/// If errors are encountered while reading pixel data, a warning is raised
+/// and the data read so far is kept in the page.
+///
+/// Metadata:
+/// This codec reads the metadata in the BMP header into
+/// metadata fields in the ImGearRasterPage.
+/// </summary>
+internal partial class BmpFormat : FormatHandlerBase
+{
+public BmpFormat()
+{
+	p();
+	r();
+}
+
+// <summary>
+// This function tests to see if the header information for a BMP file is present.
+// </summary>
+// <param name="stream"> Stream to the BMP file.</param>
+// <returns> true if the header information for a BMP file is present,
+//          otherwise false.</returns>
+public override bool CanBeDetected(ByteStream stream)
+{
+	if (!stream.CheckLength(4))
+		return false;
+
+	stream.a(IGByteOrder.LittleEndian);
+
+	short Type = stream.a();
+	
+	if (Type == 19778 || Type == 16706) // 'BM' or 'BA'
+		return true;
+
+
+	//  Old Windows and OS/2 BMPs do not have a file type marker.   Check the Header
+	//  Size to see if it matches the sizes of valid BMP header.
+	stream.Seek(-2, IGSeekOrigin.Current);
+
+	int Size = stream.b9();
+	switch(Size)
+	{
+		case 40: // Windows BMP header size
+		case 0x28000000: // 40 in big-endian byte order
+			return true;
+	}
+	
+	return false;
+}
+
+// <summary>
+// Counts the pages of a BMP file.
+// </summary>
+// <param name="stream"> Stream to the BMP file.</param>
+// <param name="frmtOptions"> Ignored for this format.</param>
+// <returns> Number of pages in the BMP file.</returns>
+public override int GetPageCount(ByteStream stream, __n5feceb66ffc86f38d952786c frmtOptions)
+{
+	int PageCount = 1;
+
+	long pagePosition = stream.Position;
+
+	stream.a(IGByteOrder.LittleEndian);
+
+	// BMP specific header
+	OS2_BMP_ARRAY_HEADER header;
+
+	header.Type = stream.a();
+
+
+	// 'BA', OS/2 1.x and 2.x BMP Array Header
+	//
+	if (header.Type == 16706)
+	{
+		// Page headers are not verified here, pages are only counted.
+		stream.Seek(-2, IGSeekOrigin.Current);
+
+		try
+		{
+			PageCount = 0;
+			do
+			{
+				header.Type = stream.a();
+				header.Size = stream.b9();
+				header.OffsetToNext = stream.b9();
+				header.ScreenWidth = stream.a();
+				header.ScreenHeight = stream.a();
+
+				PageCount ++;
+				if (header.OffsetToNext == 0)
+					break; // Last page reached
+
+				// Jump to the next page to skip padding bytes or
+				// to detect the damaged file faster
+				stream.Seek(pagePosition + header.OffsetToNext, IGSeekOrigin.Begin);
+			}
+			while (true);
+		}
+		catch(EndOfStreamException)
+		{
+			ImGearWarning.a(ImGearErrorCodes.ErrInvalidBMPPage, 
+								"BMP page corrupted. End of file occurred.");
+		}
+		finally
+		{
+			stream.Seek(0, IGSeekOrigin.Begin); // Restore
+		}
+	}
+
+	return PageCount;
+}
+
+// Returns the DWORD aligned size in bytes of a row of pixels.
+private static int ComputeRowWidth(int width, int bitsPerPixel)
+{
+	return ((width * bitsPerPixel + 31) & -32) >> 3;
+}
+
+// <summary>
+// This function creates a new raster page from a decoded BMP header
+// and selects the pixel decoder for it.
+// </summary>
+// <param name="header"> Decoded BMP header</param>
+// <returns> The new raster page</returns>
+public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 header)
+{
+	int hei = 0;
+	int wid = 0;
+	short bpp = 0;
+	short compression = 0;
+	int[] planeBits = null;
+
+	// Calculate resolution and size
+	ImGearResolution res = default(ImGearResolution);
+	res.Units = ImGearResolutionUnits.ResolutionUnitsDefault;
+
+	ImGearRasterPage imPage = null;
+
+	BmpPageHeader header2 = (BmpPageHeader)header;
+
+	switch(header2.Type)
+	{
+		case 0: //  BITMAPCOREHEADER header
+			res.XNumerator = res.YNumerator = 0;
+			res.XDenominator = res.YDenominator = 1;
+			wid = header2.bmc.bcWidth;
+			hei = header2.bmc.bcHeight;
+			bpp = header2.bmc.bcBitCount;
+			break;
+
+		case 1: // BITMAPINFOHEADER header
+			res.XNumerator = header2.bmi.biXPelsPerMeter;
+			res.YNumerator = header2.bmi.biYPelsPerMeter;
+			res.XDenominator = res.YDenominator = 1;
+			wid = header2.bmi.biWidth;
+			hei = header2.bmi.biHeight;
+			bpp = header2.bmi.biBitCount;
+
+			if ((header2.bmi.biCompression == 2 && bpp == 4) || //RLE4
+				(header2.bmi.biCompression == 1 && bpp == 8)) //RLE8
+					compression = (short)header2.bmi.biCompression;
+			break;
+
+		case 2: // OS2V2 header
+			res.XNumerator = header2.bmi2.cxResolution;
+			res.YNumerator = header2.bmi2.cyResolution;
+			res.XDenominator = res.YDenominator = 1;
+			wid = header2.bmi2.cx;
+			hei = header2.bmi2.cy;
+			bpp = header2.bmi2.cBitCount;
+			compression = (short)header2.bmi2.ulCompression;
+			break;
+	}
+
+	if (hei < 0)
+	{
+		// Set UpsideDown BMP, negative height
+		hei = -hei;
+		header2.UpsideDown = true;
+	}
+
+	switch(bpp)
+	{
+		case 1: // 1BPP
+			planeBits = new int[1] {1};	
+			imPage = new  ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsBINARY), planeBits, false);
+			header2.Decoder = NewDecode1;
+			break;
+		
+		case 4: // 4BPP
+			planeBits = new int[1] {4};	
+			imPage = new  ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsBINARY), planeBits, false);
+			if (compression == 0)
+				header2.Decoder = NewDecode4;
+			else //RLE4
+			{
+				header2.Decoder = DecodeRLE4;
+				if (header2.UpsideDown)
+				{
+					header2.UpsideDown = false;
+					ImGearWarning.a(ImGearErrorCodes.Warning_NotSupportedBMPUpsideDown, "UpsideDown is not supported for RLE.");
+				}
+			}
+			break;
+			
+		case 8: // 8BPP
+			planeBits = new int[1] {8};	
+			imPage = new  ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsBINARY), planeBits, false);
+			if (compression == 0)
+				header2.Decoder = NewDecode8;
+			else //RLE8
+			{
+				header2.Decoder = DecodeRLE8;
+				if (header2.UpsideDown)
+				{
+					ImGearWarning.a(ImGearErrorCodes.Warning_NotSupportedBMPUpsideDown, "UpsideDown is not supported for RLE");
+					header2.UpsideDown = false;
+				}
+			}
+			break;
+
+		case 16: // 16BPP
+			if (header2.Gray12)
+			{
+				planeBits = new int[1] {12};	
+				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsGRAY), planeBits, false);
+				header2.Decoder = NewDecodeGray16;
+			}
+			else
+			{
+				planeBits = new int[3] {this.CountMaskBits(header2.red_mask), 
+										this.CountMaskBits(header2.green_mask), 
+										this.CountMaskBits(header2.blue_mask)};	
+				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsRGB), planeBits, false);
+				header2.Decoder = NewDecodeRGB16;
+			}
+			break;
+	
+		case 24: // 24BPP
+			planeBits = new int[3] {8, 8, 8};	
+			imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsRGB), planeBits, false);
+			header2.Decoder = NewDecodeRGB24;
+			break;
+
+		case 32: // 32BPP
+			if (compression == 0 || compression == 3)
+			{
+				// Only the R,G,B channels are used, the 4th byte is ignored.
+				planeBits = new int[3] {8, 8, 8};	
+				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsRGB), planeBits, false);
+				header2.Decoder = NewDecodeRGB32;
+			}
+			else
+			{
+				if (header2.alpha_mask != 0)
+					planeBits = new int[4];
+				else
+					planeBits = new int[3];
+
+				planeBits[0] = this.CountMaskBits(header2.red_mask);
+				planeBits[1] = this.CountMaskBits(header2.green_mask);
+				planeBits[2] = this.CountMaskBits(header2.blue_mask);
+				if (header2.alpha_mask != 0)
+				{
+					planeBits[3] = this.CountMaskBits(header2.alpha_mask);
+					// Just in case the mask collection of bits exceeds 32,
+					// remove the alpha channel:
+					if (planeBits[0] + planeBits[1] + planeBits[2] + planeBits[3] > bpp)
+						planeBits[3] = 0;
+				}
+
+				ImGearColorSpaceIDs val = ImGearColorSpaceIDs.gcsRGB;
+				if (header2.alpha_mask != 0)
+					val = ImGearColorSpaceIDs.gcsRGB_ALPHA;
+				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(val), planeBits, false);
+				header2.Decoder = NewDecodeRGB32Bitfields;
+			}
+			break;
+	}
+
+	switch (compression)
+	{
+		case 3:
+			header2.Compression = ImGearCompressions.NONE;
+			break;
+		case 2:
+		case 1:
+			header2.Compression = ImGearCompressions.RLE;
+			break;
+		case 0:
+			header2.Compression = ImGearCompressions.NONE;
+			break;
+		default:
+			header2.Compression = ImGearCompressions.UNKNOWN;
+			break;
+	}
+
+	((ImGearPage)imPage).DIB.ImageResolution = res;
+	((ImGearPage)imPage).Metadata.Child = ((__n4e07408562bedb8b60ce05c1)header2).a();
+
+	return imPage;
+}
+
+// Reads the color table, ordered blue, green, red (and reserved when present).
+// Entries that the file doesn't hold are set to black.
+private ImGearRGBQuad[] ReadPalette(ByteStream stream, int bitCount, int colorsUsed, bool hasReserved)
+{
+	int paletteSize = RasterMath.n(bitCount);
+	int missingEntries = 0;
+
+	if (paletteSize == 0)
+	{
+		if (colorsUsed <= 0)
+			return null;
+
+		// The color table must fit in the stream
+		int entrySize = hasReserved ? 4 : 3;
+		if (colorsUsed > int.MaxValue / entrySize || !stream.CheckLength(colorsUsed * entrySize))
+			ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid ClrUsed tag.", colorsUsed);
+		paletteSize = colorsUsed;
+	}
+	else if (colorsUsed > 0 && colorsUsed < paletteSize)
+	{
+		missingEntries = paletteSize - colorsUsed;
+	}
+
+	int entriesToRead = paletteSize - missingEntries;
+	ImGearRGBQuad[] palette = new ImGearRGBQuad[paletteSize];
+
+	int index = 0;
+	for (; index < entriesToRead; index++)
+	{
+		palette[index].Blue = stream.ReadByte();
+		palette[index].Green = stream.ReadByte();
+		palette[index].Red = stream.ReadByte();
+		palette[index].Reserved = hasReserved ? stream.ReadByte() : (byte)0;
+	}
+
+	for (; index < paletteSize; index++)
+	{
+		palette[index].Blue = palette[index].Green = palette[index].Red = 0;
+		palette[index].Reserved = 0;
+	}
+
+	// A binary palette with two identical entries is read as black and white.
+	if (bitCount == 1
+		&& palette[0].Red   == palette[1].Red
+		&& palette[0].Green == palette[1].Green
+		&& palette[0].Blue  == palette[1].Blue)
+	{
+		palette[0].Red = palette[0].Green = palette[0].Blue = 0;
+		palette[1].Red = palette[1].Green = palette[1].Blue = 255;
+	}
+
+	return palette;
+}
+
+// Reads a BITMAPINFOHEADER (or a V4/V5 header), the bit field masks and the color table.
+public void ReadInfoHeader(ByteStream stream, BmpPageHeader header, int headerSize, out ImGearRGBQuad[] clrTab, BmpFormatOptions frameOptions, bool readMetaData)
+{
+	long headerStart = stream.Position;
+	clrTab = null;
+
+	header.Type = 1;
+	header.bmi.biSize = headerSize;
+	header.bmi.biWidth = stream.b9();
+	header.bmi.biHeight = stream.b9();
+	header.bmi.biPlanes = stream.a();
+	header.bmi.biBitCount = stream.a();
+	header.bmi.biCompression = stream.b9();
+	header.bmi.biSizeImage = stream.b9();
+	header.bmi.biXPelsPerMeter = stream.b9();
+	header.bmi.biYPelsPerMeter = stream.b9();
+	header.bmi.biClrUsed = stream.b9();
+	header.bmi.biClrImportant = stream.b9();
+
+	switch (header.bmi.biBitCount)
+	{
+		case 0:
+			ImGearException.ThrowError(ImGearErrorCodes.ErrNotSupported, "JPEG/PNG compressions are not supported for BMP files.");
+			break;
+
+		case 1:
+		case 4:
+		case 8:
+		case 16:
+		case 24:
+		case 32:
+			break;
+
+		default:
+			ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid BitCount tag.", (int)header.bmi.biBitCount);
+			break;
+	}
+
+	if (readMetaData)
+	{
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cbFix, header.bmi.biSize, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cx, header.bmi.biWidth, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cy, header.bmi.biHeight, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cPlanes, header.bmi.biPlanes, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cBitCount, header.bmi.biBitCount, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_ulCompression, header.bmi.biCompression, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cxResolution, header.bmi.biXPelsPerMeter, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cyResolution, header.bmi.biYPelsPerMeter, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cClrUsed, header.bmi.biClrUsed, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+		header.a().Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cClrImportant, header.bmi.biClrImportant, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+	}
+
+	switch (header.bmi.biBitCount)
+	{
+		case 1:
+		case 4:
+		case 8:
+			if (header.bmi.biCompression != 0 && header.bmi.biCompression != 1 && header.bmi.biCompression != 2)
+				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+			break;
+
+		case 24:
+			if (header.bmi.biCompression != 0)
+				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+			break;
+
+		case 16:
+			switch (header.bmi.biCompression)
+			{
+				case 0:
+					if (frameOptions.Scanner16GrayEnabbled && (short)frameOptions.Scanner16GrayType == 1)
+					{
+						header.Gray12 = true;
+						header.bmi.biClrUsed = 0;
+						header.gray_mask_1 = stream.b9();
+						header.gray_mask_2 = stream.b9();
+					}
+					else
+					{
+						// Default 5-5-5 masks
+						header.red_mask = 0x7C00;
+						header.green_mask = 0x03E0;
+						header.blue_mask = 0x001F;
+					}
+					break;
+
+				case 3: // Bit fields
+					header.red_mask = stream.b9();
+					header.green_mask = stream.b9();
+					header.blue_mask = stream.b9();
+					if (header.red_mask == 0 || header.blue_mask == 0 || header.green_mask == 0)
+						ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "BitField mask can't be 0.");
+
+					// Overlapping masks are replaced by 5-6-5 masks
+					if ((header.red_mask & header.green_mask) != 0 || (header.red_mask & header.blue_mask) != 0 || (header.green_mask & header.blue_mask) != 0)
+					{
+						header.red_mask = 0xF800;
+						header.green_mask = 0x07E0;
+						header.blue_mask = 0x001F;
+					}
+					break;
+
+				default:
+					ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+					break;
+			}
+			break;
+
+		case 32:
+			if (header.bmi.biCompression != 0)
+			{
+				if (header.bmi.biCompression == 3) // Bit fields
+				{
+					header.red_mask = stream.b9();
+					header.green_mask = stream.b9();
+					header.blue_mask = stream.b9();
+					if (header.red_mask == 0 || header.blue_mask == 0 || header.green_mask == 0)
+						ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "BitField mask can't be 0.");
+
+					// Overlapping masks are replaced by 8-8-8 masks
+					if ((header.red_mask & header.green_mask) != 0 || (header.red_mask & header.blue_mask) != 0 || (header.green_mask & header.blue_mask) != 0)
+					{
+						header.red_mask = 0xFF0000;
+						header.green_mask = 0x00FF00;
+						header.blue_mask = 0x0000FF;
+					}
+				}
+				else
+				{
+					ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+				}
+			}
+			break;
+	}
+
+	// Skip the rest of a larger (V4 or V5) header; the size field was read before this header.
+	long bytesRead = stream.Position - headerStart;
+	if (bytesRead < headerSize - 4)
+		stream.Seek(headerSize - bytesRead - 4, IGSeekOrigin.Current);
+
+	clrTab = this.ReadPalette(stream, header.bmi.biBitCount, header.bmi.biClrUsed, true);
+}
+
+public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ByteStream stream, int pageNum, bool readMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+{
+	BmpPageHeader header = new BmpPageHeader();
+	BmpFormatOptions frameOptions = (BmpFormatOptions)frmtOptions;
+
+	// RGBQUAD color table from header
+	ImGearRGBQuad[] clrTab = null;
+
+	header.Offset = stream.Position;
+
+	stream.a(IGByteOrder.LittleEndian);
+
+	header.a(new ImGearMetadataTree(ImGearMetadataFormats.gmtBMP, 1));
+
+	//  Read BMP specific header
+	header.bmf.bfType = stream.a();
+
+	int bitmapCoreHeaderSize;
+
+	// read past extraneous multi image array header
+	if (header.bmf.bfType == 0x4142) // 'BA'
+	{
+		short skipType;
+		int skipSize, offsetToNext;
+		short screenWidth;
+		short screenHeight;
+
+		// Skip unwanted pages
+		// Doesn't check header validity here.   Only checks page numbers
+		stream.Seek(-2, IGSeekOrigin.Current);
+		for (int ctr=0; ctr<=pageNum; ctr++)
+		{
+			skipType = stream.a();
+			skipSize = stream.b9();
+			offsetToNext = stream.b9();
+			screenWidth = stream.a();
+			screenHeight = stream.a();
+
+			if (ctr < pageNum)
+			{
+				if (offsetToNext == 0)
+				{
+					// No more pages to seek to
+					ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPPage, "Requested page doesn't exist in the file.", ctr, pageNum);
+				}
+				else
+				{
+					stream.Seek(header.Offset + offsetToNext, IGSeekOrigin.Begin);
+				}
+			}
+		}
+
+		// The current BMP page is found. Read the bitmap header of the page
+		header.bmf.bfType = stream.a();
+	}
+
+
+	//  Check file identifier
+	if (header.bmf.bfType != 0x4D42) // 'BM'
+	{
+		// Old Windows and OS/2 BMPs do not have a file type marker.
+		stream.Seek(-2, IGSeekOrigin.Current);
+
+		// the file has the header size as the first 4 bytes, check it
+		bitmapCoreHeaderSize = stream.b9();
+
+		// No file header, just a bitmap header
+		header.bmf.bfOffBits = 0;
+
+		// Only Windows info headers are accepted without a file header
+		if (bitmapCoreHeaderSize != 40 && bitmapCoreHeaderSize != 108 && bitmapCoreHeaderSize != 124)
+			ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Size tag.", bitmapCoreHeaderSize);
+	} //if
+	else //  filetype OK, get the rest of the header
+	{
+		header.bmf.bfSize = stream.b9();
+		header.bmf.bfReserved1 = stream.a();
+		header.bmf.bfReserved2 = stream.a();
+		header.bmf.bfOffBits = stream.b9() + (int)header.Offset; // offset to beginning of image data
+		bitmapCoreHeaderSize = stream.b9();
+	} //else //  filetype OK
+
+	switch (bitmapCoreHeaderSize)
+	{
+	case 12: // BITMAPCOREHEADER
+		header.Type = 0;
+
+		header.bmc.bcSize = bitmapCoreHeaderSize;
+		header.bmc.bcWidth = stream.a();
+		header.bmc.bcHeight = stream.a();
+		header.bmc.bcPlanes = stream.a();
+		header.bmc.bcBitCount = stream.a();
+
+		switch (header.bmc.bcBitCount)
+		{
+			case 1:
+			case 4:
+			case 8:
+			case 24:
+				if (readMetaData)
+				{
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cbFix, header.bmc.bcSize, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cx, header.bmc.bcWidth, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cy, header.bmc.bcHeight, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cPlanes, header.bmc.bcPlanes, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cBitCount, header.bmc.bcBitCount, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
+				}
+
+				// Core palettes have 3 bytes per entry
+				clrTab = this.ReadPalette(stream, header.bmc.bcBitCount, 0, false);
+				break;
+
+			default:
+				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid BitCount tag.", (int)header.bmc.bcBitCount);
+				break;
+		}
+		break;
+
+	case 40:
+	case 108:
+	case 124:
+		this.ReadInfoHeader(stream, header, bitmapCoreHeaderSize, out clrTab, frameOptions, readMetaData);
+		break;
+
+	case 64:
+		header.Type = 2;
+
+		header.bmi2.cbFix = bitmapCoreHeaderSize;
+		header.bmi2.cx = stream.b9();
+		header.bmi2.cy = stream.b9();
+		header.bmi2.cPlanes = stream.a();
+		header.bmi2.cBitCount = stream.a();
+		header.bmi2.ulCompression = stream.b9();
+		header.bmi2.cbImage = stream.b9();
+		header.bmi2.cxResolution = stream.b9();
+		header.bmi2.cyResolution = stream.b9();
+		header.bmi2.cClrUsed = stream.b9();
+		header.bmi2.cClrImportant = stream.b9();
+		header.bmi2.usUnits = stream.a();
+		header.bmi2.usReserved = stream.a();
+		header.bmi2.usRecording = stream.a();
+		header.bmi2.usRendering = stream.a();
+		header.bmi2.cSize1 = stream.b9();
+		header.bmi2.cSize2 = stream.b9();
+		header.bmi2.ulColorEncoding = stream.b9();
+		header.bmi2.ulIdentifier = stream.b9();
+
+		switch (header.bmi2.cBitCount)
+		{
+			case 1:
+			case 4:
+			case 8:
+			case 24:
+				if(readMetaData)
+				{
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cbFix, header.bmi2.cbFix, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cx, header.bmi2.cx, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cy, header.bmi2.cy, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cPlanes, header.bmi2.cPlanes, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cBitCount, header.bmi2.cBitCount, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_ulCompression, header.bmi2.ulCompression, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cxResolution, header.bmi2.cxResolution, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cyResolution, header.bmi2.cyResolution, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cClrUsed, header.bmi2.cClrUsed, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cClrImportant, header.bmi2.cClrImportant, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_usUnits, header.bmi2.usUnits, ImGearNativeDataTypes.IG_DATATYPE_SHORT, false));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_usRecording, header.bmi2.usRecording, ImGearNativeDataTypes.IG_DATATYPE_SHORT, false));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_usRendering, header.bmi2.usRendering, ImGearNativeDataTypes.IG_DATATYPE_SHORT, false));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cSize1, header.bmi2.cSize1, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cSize2, header.bmi2.cSize2, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_ulColorEncoding, header.bmi2.ulColorEncoding, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+					header.a().Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_ulIdentifier, header.bmi2.ulIdentifier, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+				}
+
+				if (header.bmi2.cBitCount <= 8)
+					clrTab = this.ReadPalette(stream, header.bmi2.cBitCount, header.bmi2.cClrUsed, true);
+
+				// A binary palette with two identical entries is read as black and white.
+				if (header.bmi2.cBitCount == 1
+					&& clrTab[0].Red   == clrTab[1].Red 
+					&& clrTab[0].Green == clrTab[1].Green 
+					&& clrTab[0].Blue  == clrTab[1].Blue)
+				{
+					clrTab[0].Blue = clrTab[0].Red = clrTab[0].Green = 0;
+					clrTab[1].Blue = clrTab[1].Red = clrTab[1].Green = 255;
+				}
+				break;
+			default:
+				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPBitCount, "Invalid BitCount tag.", (int)header.bmi2.cBitCount);
+				break;
+		}
+
+		switch (header.bmi.biBitCount)
+		{
+			case 0:
+			case 1:
+			case 4:
+			case 8:
+			case 24:
+				if (header.bmi.biCompression != 0)
+					ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+				break;
+
+			default:
+				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+				break;
+		}
+		break;
+
+	default:
+		ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Size tag.", bitmapCoreHeaderSize);
+		break;
+	} //switch
+
+	if (readMetaData)
+	{
+		header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_Type, header.Type, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+	}
+
+	header.a(clrTab);
+
+	return header;
+}
+
+// Seeks to the pixel data of the page and runs the decoder chosen by CreatePage.
+public override void DecodePixels(ImGearRasterPage page, ByteStream stream, __n4e07408562bedb8b60ce05c1 header)
+{
+	BmpPageHeader frameOptions = (BmpPageHeader)header;
+
+	if (frameOptions.bmf.bfOffBits != 0)
+		stream.Seek(frameOptions.bmf.bfOffBits, IGSeekOrigin.Begin);
+
+	frameOptions.Decoder(page, stream, frameOptions);
+}
+
+private void NewDecode1(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+{
+	DibRowWriter dib = (DibRowWriter)((ImGearPage)page).DIB;
+
+	int span = ComputeRowWidth(dib.Width, 1);
+	byte[] buff = new byte[span];
+
+	int[] bitfieldsBuffer = PixelConverter.b(dib.Width);
+
+	try
+	{
+		for (int row = 0; row < dib.Height; row++)
+		{			
+			stream.Read(buff, 0, span);
+			PixelConverter.a(buff, 0, bitfieldsBuffer, dib.Width);
+
+			if (header.UpsideDown)
+			{
+				dib.a[row] = PixelConverter.b(bitfieldsBuffer);
+			}
+			else
+			{
+				dib.a[dib.Height - 1 - row] = PixelConverter.b(bitfieldsBuffer);
+			}
+		}		
+	}
+	catch (EndOfStreamException)
+	{
+		ImGearWarning.a(ImGearErrorCodes.Warning_CorruptedBMPPixels, "BMP file pixel data read failed.");
+	}
+	finally
+	{
+		stream.Seek(0, IGSeekOrigin.Begin);
+	}
+}
+
+
+private void NewDecode4(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+{
+	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	int span = ComputeRowWidth(dib.Width, 4);
+	byte[] buff = new byte[span];
+
+	ImGearArrayRef lineArrayRef;
+
+	for (int row = 0; row < dib.Height; row++)
+	{
+		if (header.UpsideDown)
+			lineArrayRef = dib.GetRaster(row);
+		else
+			lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
+
+		stream.Read(buff, 0, span);
+		PixelConverter.g(buff, 0, (byte[])lineArrayRef.Content, lineArrayRef.Offset, dib.Width);
+	}
+}
+
+
+private void NewDecode8(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+{
+	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+
+	int span = ComputeRowWidth(dib.Width, 8);
+
+	if (header.UpsideDown)
+	{
+		for (int row = 0; row < dib.Height; row++)
+		{
+			ImGearArrayRef lineArrayRef = dib.GetRaster(row);
+			stream.Read((byte[])lineArrayRef.Content, lineArrayRef.Offset, span);
+		}
+	}
+	else // asOriginalBMP
+	{
+		for (int row = 0; row < dib.Height; row++)
+		{
+			ImGearArrayRef lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
+			stream.Read((byte[])lineArrayRef.Content, lineArrayRef.Offset, span);
+		}
+	}
+}
+
+
+private void NewDecodeRGB24(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+{
+	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	int span = ComputeRowWidth(dib.Width, 24);
+
+	try
+	{
+		for (int row = 0; row < dib.Height; row++)
+		{
+			ImGearArrayRef lineArrayRef;
+
+			if (header.UpsideDown)
+				lineArrayRef = dib.GetRaster(row);
+			else
+				lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
+
+			stream.Read((byte[])lineArrayRef.Content, lineArrayRef.Offset, span);
+			PixelConverter.b((byte[])lineArrayRef.Content, lineArrayRef.Offset, dib.Width);
+		}
+	}
+	catch (EndOfStreamException)
+	{
+		ImGearWarning.a(ImGearErrorCodes.Warning_CorruptedBMPPixels, "BMP file pixel data read failed.");
+	}
+	finally
+	{
+		stream.Seek(0, IGSeekOrigin.Begin);
+	}
+}
+
+
+private void NewDecodeRGB32(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+{
+	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+
+	int span = ComputeRowWidth(dib.Width, 32);
+	byte[] lineArray = new byte[span];
+
+	for (int row = 0; row < dib.Height; row++)
+	{
+		ImGearArrayRef lineArrayRef;
+
+		if (header.UpsideDown)
+			lineArrayRef = dib.GetRaster(row);
+		else
+			lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
+
+		stream.Read(lineArray, 0, span);
+		PixelConverter.b(lineArray, (byte[])lineArrayRef.Content, lineArrayRef.Offset, dib.Width);
+	}
+}
+
+
+private void NewDecodeGray16(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+{
+	// The custom 12-bit gray format is not supported.
+	ImGearException.ThrowError(ImGearErrorCodes.ErrNotSupported, "Custom 12-bit gray BMP format is not supported.");
+}
+
+
+private void NewDecodeRGB16(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+{
+	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	int span = ComputeRowWidth(dib.Width, 16);
+
+	// record length is DWORD aligned
+	int padding = span - dib.Width * 2;
+
+	short[] buff = new short[dib.Width];
+	for (int row = 0; row < dib.Height; row++)
+	{
+		ImGearArrayRef lineArrayRef;
+
+		if (header.UpsideDown)
+			lineArrayRef = dib.GetRaster(row);
+		else
+			lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
+
+		for (int i = 0; i < dib.Width; i++)
+			buff[i] = stream.a();
+
+		if (padding > 0)
+		{
+			stream.Seek(padding, IGSeekOrigin.Current);
+		}
+
+		PixelConverter.a(buff, lineArrayRef.Content as byte[], lineArrayRef.Offset, dib.Width, header.red_mask, header.green_mask, header.blue_mask);
+	}
+}
+
+
+private void NewDecodeRGB32Bitfields(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+{
+	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	int span = ComputeRowWidth(dib.Width, 32);
+
+	// record length is DWORD aligned
+	int padding = span - dib.Width * 4;
+
+	int[] buff = new int[dib.Width];
+	for (int row = 0; row < dib.Height; row++)
+	{
+		ImGearArrayRef lineArrayRef;
+
+		if (header.UpsideDown)
+			lineArrayRef = dib.GetRaster(row);
+		else
+			lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
+
+		for (int i = 0; i < dib.Width; i++)
+			buff[i] = stream.b9();
+
+		if (padding > 0)
+		{
+			stream.Seek(padding, IGSeekOrigin.Current);
+		}
+
+		PixelConverter.a(buff, lineArrayRef.Content as byte[], lineArrayRef.Offset, dib.Width, header.red_mask, header.green_mask, header.blue_mask, header.alpha_mask);
+	}
+
+}
+
+
+private void DecodeRLE8(ImGearRasterPage page, ByteStream Stream, BmpPageHeader header)
+{
+	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	int width = ComputeRowWidth(dib.Width, 8);
+	Rle8Decoder state = new Rle8Decoder();
+
+	try
+	{
+		for (int row = 0; row < dib.Height; row++)
+		{
+			ImGearArrayRef lineArrayRef;
+
+			if (header.UpsideDown)
+				lineArrayRef = dib.GetRaster(row);
+			else
+				lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
+
+			state.ReadAndDecodeRow(Stream, (byte[])lineArrayRef.Content, lineArrayRef.Offset, width);
+		}
+	}
+	catch (EndOfStreamException)
+	{
+		ImGearWarning.a(ImGearErrorCodes.Warning_CorruptedBMPPixels, "BMP file pixel data read failed.");
+	}
+	finally
+	{
+		Stream.Seek(0, IGSeekOrigin.Begin);
+	}
+
+}
+
+private void DecodeRLE4(ImGearRasterPage page, ByteStream Stream, BmpPageHeader header)
+{
+	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	Rle4Decoder state = new Rle4Decoder();
+	int width = ComputeRowWidth(dib.Width, 8);
+	byte[] buff = new byte[width];
+
+	try
+	{
+		for (int row = 0; row < dib.Height; row++)
+		{
+			ImGearArrayRef lineArrayRef;
+
+			if (header.UpsideDown)
+				lineArrayRef = dib.GetRaster(row);
+			else
+				lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
+
+			state.ReadAndDecodeRow(Stream, buff, 0, width);
+			PixelConverter.g(buff, 0, (byte[])lineArrayRef.Content, lineArrayRef.Offset, width);
+		}
+	}
+	catch (EndOfStreamException)
+	{
+		ImGearWarning.a(ImGearErrorCodes.Warning_CorruptedBMPPixels, "BMP file pixel data read failed.");
+	}
+	finally
+	{
+		Stream.Seek(0, IGSeekOrigin.Begin);
+	}
+
+}
+
+// returns the number of bits set in a contiguous mask
+private int CountMaskBits(int mask)
+{
+	if (mask == 0) return 0;
+
+	while ((mask & 1) == 0)
+		mask = (mask >> 1) & int.MaxValue;
+
+	int mask_bits = 0;
+	while (mask != 0)
+	{
+		mask_bits++;
+		mask = (mask >> 1) & int.MaxValue;
+	}
+
+	return mask_bits;
+}
+
+
+// <summary>
+// Writes a color table to the stream, ordered blue, green, red
+// (and reserved when rev is set).
+// </summary>
+private void WritePalette(ImGearRGBQuad[] clrTab, ByteStream stream, bool rev)
+{
+	if (clrTab == null)
+		return;
+
+	if (rev)
+		for (int i = 0; i < clrTab.Length; i++)
+		{
+		    stream.c(clrTab[i].Blue);
+		    stream.c(clrTab[i].Green);
+		    stream.c(clrTab[i].Red);
+		    stream.c(clrTab[i].Reserved);
+		}
+	else
+		for (int i = 0; i < clrTab.Length; i++)
+		{
+		    stream.c(clrTab[i].Blue);
+		    stream.c(clrTab[i].Green);
+		    stream.c(clrTab[i].Red);
+		}
+}
+
+// <summary>
+// This function is used to get the values stored in the metadata
+// of a BMP page.
+// </summary>
+//      <param name="format"> Metadata format.
+//      <param name="tag"> Metadata tag of the tree.
+// <returns> Values stored in metadata.
+public BmpMetadataValues ReadBmpMetadata(ImGearRasterPage page, ImGearMetadataFormats format, int tag)
+{
+	BmpMetadataValues clrHeader = new BmpMetadataValues();
+	ImGearMetadataNode metaData = ((ImGearPage)page).Metadata.Child;
+
+	if (metaData != null && metaData is ImGearMetadataTree)
+	{
+		ImGearMetadataTree metaDataTree = (ImGearMetadataTree)metaData;
+		if (metaDataTree.Format == format && metaDataTree.Tag == tag)
+		{
+			foreach (ImGearMetadataNode leaf in metaDataTree.Children)
+			{
+				if (!(leaf is ImGearMetadataLeaf))
+					continue;
+
+				ImGearMetadataLeaf metaNode = (ImGearMetadataLeaf)leaf;
+				if (metaNode.Format != ImGearMetadataFormats.gmtBMP || !(metaNode.Data is int))
+					break;
+
+				switch ((ImGearBMPTagIDs)metaNode.Tag)
+				{
+					case ImGearBMPTagIDs.gtBMP_cClrUsed:
+						clrHeader.ClrUsed = metaNode.Data;
+						break;
+
+					case ImGearBMPTagIDs.gtBMP_cClrImportant:
+						clrHeader.ClrImportant = metaNode.Data;
+						break;
+
+					case ImGearBMPTagIDs.gtBMP_usRecording:
+						clrHeader.Recording = metaNode.Data;
+						break;
+
+					case ImGearBMPTagIDs.gtBMP_usRendering:
+						clrHeader.Rendering = metaNode.Data;
+						break;
+
+					case ImGearBMPTagIDs.gtBMP_cSize1:
+						clrHeader.Size1 = metaNode.Data;
+						break;
+
+					case ImGearBMPTagIDs.gtBMP_cSize2:
+						clrHeader.Size2 = metaNode.Data;
+						break;
+
+					case ImGearBMPTagIDs.gtBMP_ulColorEncoding:
+						clrHeader.ColorEncoding = metaNode.Data;
+						break;
+
+					case ImGearBMPTagIDs.gtBMP_ulIdentifier:
+						clrHeader.Identifier = metaNode.Data;
+						break;
+
+					case ImGearBMPTagIDs.gtBMP_usUnits:
+						clrHeader.Units = metaNode.Data;
+						break;
+				}
+			}
+		}
+	}
+
+	return clrHeader;
+}
+
+// Converts a row of packed pixels into the output buffer and writes it.
+private void EncodePackedRow(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+{
+	ImGearArrayRef lineArrayRef;
+	ImGearDIB dib = ((ImGearPage)page).DIB;
+
+	lineArrayRef = planesAccessor.a(dib, l, planesAccessor);
+	PixelConverter.a((int[])lineArrayRef.Content, paramOffset.outputBuffer, lineArrayRef.Offset, paramOffset.outputSize);
+	stream.d(paramOffset.outputBuffer);
+}
+
+// Converts a row of pixels to palette indexes in the output buffer and writes it.
+private void EncodePaletteRow(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+{
+	ImGearArrayRef lineArrayRef;
+
+	lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+
+	PixelConverter.h((byte[])lineArrayRef.Content, lineArrayRef.Offset, paramOffset.outputBuffer, paramOffset.outputSize, ((ImGearPage)page).DIB.Width);
+
+	stream.d(paramOffset.outputBuffer);
+}
+
+// Writes a row of pixels as it is.
+private void EncodeRawRow(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+{
+	ImGearArrayRef lineArrayRef;
+
+	lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+
+	stream.Write((byte[])lineArrayRef.Content, lineArrayRef.Offset, paramOffset.outputSize);
+}
+
+private int getPlanesCount(int[] aplanes)
+{
+	int bpp = 0;
+	for (int i = 0; i < aplanes.Length; i++)
+		 bpp += aplanes[i];
+
+	return bpp;
+}
+
+// Writes a row of 24-bit pixels in BGR order.
+private void EncodeRGB24Row(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+{
+	ImGearArrayRef lineArrayRef;
+
+	lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+
+	Array.Copy((byte[])lineArrayRef.Content, lineArrayRef.Offset, paramOffset.outputBuffer, 0, paramOffset.outputSize);
+
+	PixelConverter.b(paramOffset.outputBuffer, 0, ((ImGearPage)page).DIB.Width);
+	stream.Write(paramOffset.outputBuffer, 0, paramOffset.outputSize);
+}
+
+
+private void TransferRowOut(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+{
+}
+
+private void ConvertRowIn(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+{
+}
+
+
+private void EncodeRle4Row(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+{
+	ImGearArrayRef lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+
+	Rle4Encoder encoder = new Rle4Encoder(paramOffset.LastLineToProcess);
+	encoder.EncodeRow(stream, (byte[])lineArrayRef.Content, lineArrayRef.Offset, ((ImGearPage)page).DIB.Width, l);
+}
+
+
+private void EncodeRle8Row(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+{
+	ImGearArrayRef lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+
+	Rle8Encoder encoder = new Rle8Encoder(paramOffset.LastLineToProcess);
+	encoder.EncodeRow(stream, (byte[])lineArrayRef.Content, lineArrayRef.Offset, ComputeRowWidth(((ImGearPage)page).DIB.Width, 8), l);
+}
+
+// Returns four empty plane bit counts.
+private int[] GetEmptyPlaneBits(int[] planes, int count)
+{
+	int[] planeBits = new int[4];
+	planeBits[0] = planeBits[1] = planeBits[2] = planeBits[3] = 0;
+	return planeBits;
+}
+
+public partial class BmpPageHeader : __n4e07408562bedb8b60ce05c1
+{
+	public override ImGearCompressions CommonCompression => Compression;
+}
+
+public partial class BmpFormatOptions : __n5feceb66ffc86f38d952786c
+{
+}
+
+public partial class BmpMetadataValues
+{
+}
+
+public partial class BmpFormatDescriptor
+{
+	public BmpFormatDescriptor(IGBMPFormatIDs formatID) {
+		FormatID = formatID;
+	}
+}
+
+}
+}

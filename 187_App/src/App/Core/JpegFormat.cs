@@ -1,0 +1,70 @@
+using c;
+using ImageGear.Formats;
+using TiffCodecs;
+
+namespace App.Core
+{
+	internal partial class JpegFormat
+	{
+		public class JfifThumbnailFormat : FormatBase
+		{
+			public class ThumbnailDecoder : DecoderBase2
+			{
+				public void Read(ByteStream stream)
+				{
+					// Only extension codes 16, 17 and 19 are accepted; any other value is rejected
+					// through ImGearException with FormatNotSupported.
+					short num = stream.ReadByte();
+					short num2 = num;
+					switch (num2)
+					{
+					case 16:
+					case 17:
+					case 19:
+						break;
+					default:
+						global::ImageGear.Core.ImGearException.ThrowError(global::ImageGear.Core.ImGearErrorCodes.FormatNotSupported, "JFIF ExtensionCode is wrong.");
+						break;
+					}
+				}
+
+				public global::ImageGear.Core.ImGearRasterPage CreateThumbnailPage(JpegFormat2.JpegHeaderData header)
+				{
+					ImGearFileFormats.Filters.Get(ImGearFormats.Jpeg);
+					var jpegheader = header.JPEGHeader;
+					// The page is always 8 bits per channel across three RGB channels, sized from
+					// the JFIF thumbnail width and height in the header.
+					global::ImageGear.Core.ImGearRasterPage result = new global::ImageGear.Core.ImGearRasterPage((int)jpegheader.JFIF.ThumbnailWidth, (int)jpegheader.JFIF.ThumbnailHeight, new global::ImageGear.Core.ImGearColorSpace(global::ImageGear.Core.ImGearColorSpaceIDs.Rgb), new int[]
+					{
+						8,
+						8,
+						8
+					}, false);
+					return result;
+				}
+
+				public void DecodeThumbnailPixels(global::ImageGear.Core.ImGearRasterPage page, ByteStream stream)
+				{
+					// Rewinds to the start so the JPEG decoder reads the thumbnail from its first
+					// byte, whatever the stream position before.
+					stream.Seek(0L, global::ImageGear.Core.IGSeekOrigin.Begin);
+					ImGearFileFormats.Filters.Get(ImGearFormats.Jpeg);
+					var jpegheader = this.JPEGHeader;
+					JpegFormat.a((DibBuffer)page.DIB, stream, jpegheader);
+				}
+
+				public override ImGearCompressions CommonCompression
+				{
+					get
+					{
+						return ImGearCompressions.Jpeg;
+					}
+				}
+
+				public ThumbnailDecoder()
+				{
+				}
+			}
+		}
+	}
+}

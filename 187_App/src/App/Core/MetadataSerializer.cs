@@ -1,0 +1,823 @@
+using System;
+using ImageGear.Core;
+using ImageGear.Formats;
+using TiffCodecs;
+
+namespace App.Core
+{
+	/// <summary>
+	/// Component: Codec
+	/// Responsibility: The facility to convert NAA (IPTC) metadata records
+	///                 to and from the metadata tree representation.
+	/// </summary>
+	internal class MetadataSerializer
+	{
+		/// <summary>
+		/// This byte starts every NAA record, and reading stops at the first byte that does not
+		/// match it.
+		/// </summary>
+		private const int IPTC_RECORD_START_TAG = 0x1c;
+
+		/// <summary>
+		/// Contains information about the location of metadata tags inside NAA files, their data types and lengths.
+		/// </summary>
+		private class TagDescriptor
+		{
+			/***
+				For more details regarding the format of NAA metadata, see
+				http://www.naa.org/technology/infointerchange/pdf/NAA_IIMV4.1_Jul99.pdf
+						
+			***/
+
+			public int RecordId; // The NAA metadata record number
+			public int TagId; // The NAA metadata tag number
+			public ImGearNativeDataTypes TagType; // The NAA metadata search default data type spec
+			public int TagLength; // The NAA metadata tag default length
+
+			public TagDescriptor(int record_id, int tagID, ImGearNativeDataTypes tagType, int tagLength)
+			{
+				this.RecordId=record_id;
+				this.TagId=tagID;
+				TagType=tagType;
+				this.TagLength=tagLength;
+			}
+		}
+
+		/// <summary>
+		/// Stores the header and data of a single NAA record.
+		/// </summary>
+		private class TagEntry
+		{
+			public byte RecordNumber;
+			public byte TagNumber;
+			/// <summary>
+			/// The high bit marks an extended length. The low 15 bits then give how many size bytes
+			/// follow.
+			/// </summary>
+			public short DataLength;
+			public byte[] Data;
+
+			public TagEntry()
+			{
+			}
+
+			/// <summary>
+			/// Reads the record number, tag number and data length from the stream.
+			/// </summary>
+			/// <param name="stream"></param>
+			public void ReadHeader(ByteStream stream)
+			{
+				this.RecordNumber=stream.ReadByte();
+				TagNumber=stream.ReadByte();
+				DataLength=stream.ReadShort();
+			}
+		}
+
+		/// <summary>
+		/// Table of all possible NAA tags structure.
+		/// </summary>
+		private static TagDescriptor[] tagDescriptors = new TagDescriptor[]
+			{
+				new TagDescriptor(1,0, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(1,5, ImGearNativeDataTypes.TypeChar,1024),
+				new TagDescriptor(1,20, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(1,22, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(1,30, ImGearNativeDataTypes.TypeChar,10),
+				new TagDescriptor(1,40, ImGearNativeDataTypes.TypeChar,8),
+				new TagDescriptor(1,50, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(1,60, ImGearNativeDataTypes.TypeChar,1),
+				new TagDescriptor(1,70, ImGearNativeDataTypes.TypeChar,8),
+				new TagDescriptor(1,80, ImGearNativeDataTypes.TypeChar,11),
+				new TagDescriptor(1,90, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(1,100, ImGearNativeDataTypes.TypeChar,80),
+				new TagDescriptor(1,120, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(1,122, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(2,0, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(2,3, ImGearNativeDataTypes.TypeChar,67),
+				new TagDescriptor(2,4, ImGearNativeDataTypes.TypeChar,68),
+				new TagDescriptor(2,5, ImGearNativeDataTypes.TypeChar,64),
+				new TagDescriptor(2,7, ImGearNativeDataTypes.TypeChar,64),
+				new TagDescriptor(2,8, ImGearNativeDataTypes.TypeChar,2),
+				new TagDescriptor(2,10, ImGearNativeDataTypes.TypeChar,1),
+				new TagDescriptor(2,12, ImGearNativeDataTypes.TypeChar,236),
+				new TagDescriptor(2,15, ImGearNativeDataTypes.TypeChar,3),
+				new TagDescriptor(2,20, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,22, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,25, ImGearNativeDataTypes.TypeChar,64),
+				new TagDescriptor(2,26, ImGearNativeDataTypes.TypeChar,3),
+				new TagDescriptor(2,27, ImGearNativeDataTypes.TypeChar,64),
+				new TagDescriptor(2,30, ImGearNativeDataTypes.TypeChar,8),
+				new TagDescriptor(2,35, ImGearNativeDataTypes.TypeChar,11),
+				new TagDescriptor(2,37, ImGearNativeDataTypes.TypeChar,8),
+				new TagDescriptor(2,38, ImGearNativeDataTypes.TypeChar,11),
+				new TagDescriptor(2,40, ImGearNativeDataTypes.TypeChar,256),
+				new TagDescriptor(2,42, ImGearNativeDataTypes.TypeChar,2),
+				new TagDescriptor(2,45, ImGearNativeDataTypes.TypeChar,10),
+				new TagDescriptor(2,47, ImGearNativeDataTypes.TypeChar,8),
+				new TagDescriptor(2,50, ImGearNativeDataTypes.TypeChar,8),
+				new TagDescriptor(2,55, ImGearNativeDataTypes.TypeChar,8),
+				new TagDescriptor(2,60, ImGearNativeDataTypes.TypeChar,11),
+				new TagDescriptor(2,62, ImGearNativeDataTypes.TypeChar,8),
+				new TagDescriptor(2,63, ImGearNativeDataTypes.TypeChar,11),
+				new TagDescriptor(2,65, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,70, ImGearNativeDataTypes.TypeChar,10),
+				new TagDescriptor(2,75, ImGearNativeDataTypes.TypeChar,1),
+				new TagDescriptor(2,80, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,85, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,90, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,92, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,95, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,100, ImGearNativeDataTypes.TypeChar,3),
+				new TagDescriptor(2,101, ImGearNativeDataTypes.TypeChar,64),
+				new TagDescriptor(2,103, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,105, ImGearNativeDataTypes.TypeChar,256),
+				new TagDescriptor(2,110, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,115, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,116, ImGearNativeDataTypes.TypeChar,128),
+				new TagDescriptor(2,118, ImGearNativeDataTypes.TypeChar,128),
+				new TagDescriptor(2,120, ImGearNativeDataTypes.TypeChar,2000),
+				new TagDescriptor(2,122, ImGearNativeDataTypes.TypeChar,32),
+				new TagDescriptor(2,125, ImGearNativeDataTypes.TypeUnknown,7360),
+				new TagDescriptor(2,130, ImGearNativeDataTypes.TypeChar,2),
+				new TagDescriptor(2,131, ImGearNativeDataTypes.TypeChar,1),
+				new TagDescriptor(2,135, ImGearNativeDataTypes.TypeChar,3),
+				new TagDescriptor(2,150, ImGearNativeDataTypes.TypeChar,2),
+				new TagDescriptor(2,151, ImGearNativeDataTypes.TypeChar,6),
+				new TagDescriptor(2,152, ImGearNativeDataTypes.TypeChar,2),
+				new TagDescriptor(2,153, ImGearNativeDataTypes.TypeChar,6),
+				new TagDescriptor(2,154, ImGearNativeDataTypes.TypeChar,64),
+				new TagDescriptor(2,200, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(2,201, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(2,202, ImGearNativeDataTypes.TypeUnknown,0),
+				new TagDescriptor(3,0, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(3,10, ImGearNativeDataTypes.TypeUnknown,16),
+				new TagDescriptor(3,20, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(3,30, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(3,40, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(3,50, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(3,55, ImGearNativeDataTypes.TypeByte,1),
+				new TagDescriptor(3,60, ImGearNativeDataTypes.TypeByte,2),
+				new TagDescriptor(3,64, ImGearNativeDataTypes.TypeByte,1),
+				new TagDescriptor(3,65, ImGearNativeDataTypes.TypeByte,4),
+				new TagDescriptor(3,66, ImGearNativeDataTypes.TypeUnknown,0),
+				new TagDescriptor(3,70, ImGearNativeDataTypes.TypeUnknown,0),
+				new TagDescriptor(3,80, ImGearNativeDataTypes.TypeUnknown,131072),
+				new TagDescriptor(3,84, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(3,85, ImGearNativeDataTypes.TypeUnknown,0),
+				new TagDescriptor(3,86, ImGearNativeDataTypes.TypeByte,1),
+				new TagDescriptor(3,90, ImGearNativeDataTypes.TypeByte,1),
+				new TagDescriptor(3,100, ImGearNativeDataTypes.TypeByte,1),
+				new TagDescriptor(3,102, ImGearNativeDataTypes.TypeByte,1),
+				new TagDescriptor(3,110, ImGearNativeDataTypes.TypeUnknown,4),
+				new TagDescriptor(3,120, ImGearNativeDataTypes.TypeByte,1),
+				new TagDescriptor(3,125, ImGearNativeDataTypes.TypeByte,0),
+				new TagDescriptor(3,130, ImGearNativeDataTypes.TypeByte,1),
+				new TagDescriptor(3,135, ImGearNativeDataTypes.TypeByte,0),
+				new TagDescriptor(3,140, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(3,145, ImGearNativeDataTypes.TypeShort,1),
+				new TagDescriptor(7,10, ImGearNativeDataTypes.TypeBool,1),
+				new TagDescriptor(7,20, ImGearNativeDataTypes.TypeVariable,0),
+				new TagDescriptor(7,90, ImGearNativeDataTypes.TypeVariable,0),
+				new TagDescriptor(7,95, ImGearNativeDataTypes.TypeVariable,0),
+				new TagDescriptor(8,10, ImGearNativeDataTypes.TypeUnknown,0),
+				new TagDescriptor(9,10, ImGearNativeDataTypes.TypeVariable,0)
+			};
+
+		private MetadataSerializer()
+		{
+		}
+
+		/// <summary>
+		/// Gets the record tree with the given record number from the tree,
+		/// creating and inserting it if it does not exist yet.
+		/// </summary>
+		/// <param name="tree">Existing metadata tree where the record tree is to be inserted.</param>
+		/// <param name="RecordID">The NAA record number.</param>
+		/// <returns>The record tree.</returns>
+		private static ImGearMetadataTree GetRecordTree(ImGearMetadataTree tree, int RecordID)
+		{
+			// 999 marks a record number with no IPTC record tag. All such records share a single
+			// tree under that tag.
+			ImGearIPTCRecordTags tag=(ImGearIPTCRecordTags)999;
+			switch(RecordID)
+			{
+				case 1:
+					tag=ImGearIPTCRecordTags.ENVELOPERECORD;
+					break;
+
+				case 2:
+					tag=ImGearIPTCRecordTags.APPLICATIONRECORD;
+					break;
+
+				case 3:
+					tag=ImGearIPTCRecordTags.NEWSPHOTORECORD;
+					break;
+
+				case 7:
+					tag=ImGearIPTCRecordTags.TEXTRECORD;
+					break;
+
+				case 8:
+					tag=ImGearIPTCRecordTags.FORMRECORD;
+					break;
+
+				case 9:
+					tag=ImGearIPTCRecordTags.INFORECORD;
+					break;
+
+				default:
+					break;
+			}
+			
+			ImGearMetadataTree ret=null;
+			for(int i=0; i<tree.Children.Count ; i++)
+			{
+				ImGearMetadataNode node=tree.Children[i];
+				// The last matching child wins if more than one record tree has the same tag.
+				if(node is ImGearMetadataTree && node.Tag==(int)tag)
+					ret=(ImGearMetadataTree)node;
+			}
+
+			if(ret==null)
+			{
+				ret=new ImGearMetadataTree(ImGearMetadataFormats.IptcNewNaaMetadata, (int)tag);
+				tree.Children.Add(ret);
+			}
+			
+			return ret;
+		}
+																															  
+		/// <summary>
+		/// Gets the data type of an NAA record according to the length of its data.
+		/// </summary>
+		/// <param name="rec">NAA record.</param>
+		/// <returns>The data type.</returns>
+		private static ImGearNativeDataTypes GetTypeByLength(TagEntry rec)
+		{
+			ImGearNativeDataTypes ndt=ImGearNativeDataTypes.TypeUnknown;
+			// Data lengths 3 and above all map to Int, so a 3-byte record is read as one int
+			// padded to 4 bytes.
+			switch(rec.Data.Length)
+			{
+				case 1:
+					ndt=ImGearNativeDataTypes.TypeByte;
+					break;
+
+				case 2:
+					ndt=ImGearNativeDataTypes.TypeShort;
+					break;
+
+				case 3:
+					ndt=ImGearNativeDataTypes.TypeInt;
+					break;
+
+				case 4:
+					ndt=ImGearNativeDataTypes.TypeInt;
+					break;
+
+				default:
+					ndt=ImGearNativeDataTypes.TypeInt;
+					break;
+			}
+			return ndt;
+		}
+
+		/// <summary>
+		/// Gets the metadata type of an NAA tag according to the actual instance.
+		/// </summary>
+		/// <param name="rec"></param>
+		/// <param name="data"></param>
+		/// <returns></returns>
+		private static ImGearNativeDataTypes GetTypeByData(TagEntry rec, object data)
+		{
+			ImGearNativeDataTypes ndt=ImGearNativeDataTypes.TypeUnknown;
+
+			if(data is byte[] || data is sbyte[])
+			{
+				ndt=ImGearNativeDataTypes.TypeByte;
+			}
+			else if(data is short[] || data is ushort[])
+			{
+				ndt=ImGearNativeDataTypes.TypeShort;
+			}
+			else if(data is int[] || data is uint[])
+			{
+				ndt=ImGearNativeDataTypes.TypeInt;
+			}
+			else 
+			{
+				// Only byte, short and int arrays (signed or unsigned) can be written for Variable
+				// tags. Any other data type throws.
+				ImGearException.ThrowError(ImGearErrorCodes.UNKNOWN_INGEAR_FAILURE);
+			}
+			
+			return ndt;
+		}
+
+		/// <summary>
+		/// Looks up the tag id, default length and default data type of an NAA record in the tag table.
+		/// </summary>
+		/// <param name="rec">The NAA record.</param>
+		/// <param name="tagID"></param>
+		/// <param name="length"></param>
+		/// <param name="type"></param>
+		private static void LookupTag( TagEntry rec, out int tagID, out int length, out ImGearNativeDataTypes type)
+		{
+			// If the record/tag pair is not in the table, the tag id becomes 999, the type
+			// Unknown, and the length the actual data length.
+			tagID=999;
+			type=ImGearNativeDataTypes.TypeUnknown;
+			length=rec.Data.Length;
+
+			for (int i=0; i < tagDescriptors.Length; i++)
+			{
+				if(tagDescriptors[i].RecordId==rec.RecordNumber && tagDescriptors[i].TagId==rec.TagNumber)
+				{
+					// The table's tag id equals the record's tag number, so a match changes only
+					// the type and the length.
+					tagID=tagDescriptors[i].TagId;
+					type=tagDescriptors[i].TagType;
+					length=tagDescriptors[i].TagLength;
+					break;
+				}
+			}
+		}
+
+		/// <summary>
+		/// Gets the corresponding IPTC format of the record tree.
+		/// </summary>
+		/// <param name="tree"></param>
+		/// <returns>The IPTC format of the tree.</returns>
+		private static ImGearMetadataFormats GetRecordFormat(ImGearMetadataTree tree)
+		{
+			ImGearMetadataFormats format=tree.Format;
+			switch(tree.Tag)
+			{
+				case 1:
+					format=ImGearMetadataFormats.IptcEnvelopeMetadata;
+					break;
+
+				case 2:
+					format=ImGearMetadataFormats.IptcApplicationMetadata;
+					break;
+
+				case 3:
+					format=ImGearMetadataFormats.IptcNewsPhotoMetadata;
+					break;
+
+				case 7:
+					format=ImGearMetadataFormats.TextRecordMetadata;
+					break;
+
+				case 8:
+					format=ImGearMetadataFormats.FormDataRecordMetadata;
+					break;
+
+				case 9:
+					format=ImGearMetadataFormats.TextInformationMetadata;
+					break;
+				
+				default:
+					break;
+			}	
+			return format;
+		}
+
+		/// <summary>																			   
+		/// Converts the NAA data from the byte array to the value stored in the tree node.
+		/// </summary>
+		/// <param name="databuffer"></param>
+		/// <param name="type"></param>
+		/// <returns></returns>
+		private static object readData(byte[] databuffer, ImGearNativeDataTypes type)
+		{
+			int leftover=0;
+			object data;
+
+			switch (type)
+			{
+				case ImGearNativeDataTypes.TypeShort:
+				case ImGearNativeDataTypes.TypeWord:
+						
+					// An odd byte count rounds up by one element. For example, 5 bytes give 3
+					// shorts, and 6 bytes give 2 ints under the Int case.
+					leftover=databuffer.Length%2==0?0:1;
+					data=ArrayHelper.ConvertToShortArray(databuffer.Length/2+leftover, databuffer, 0, IGByteOrder.IG_MSBFIRST);
+					break;
+				case ImGearNativeDataTypes.TypeInt:
+					leftover=databuffer.Length%4==0?0:1;
+					data=ArrayHelper.ConvertToIntArray(databuffer.Length/4+leftover, databuffer, 0, IGByteOrder.IG_MSBFIRST);
+					break;
+				case ImGearNativeDataTypes.TypeChar:
+					// Char tags are decoded as strings, while unknown and byte types keep the raw
+					// byte array.
+					data=PsdStringCodec.ConvertToString(databuffer.Length, databuffer, 0);
+					break;
+				default:
+					// The raw buffer itself is stored in the leaf, not a copy.
+					data=databuffer;
+					break;
+			}
+			
+			return data;
+		}
+
+		/// <summary>
+		/// Reads the NAA records from the stream into a metadata tree.
+		/// </summary>
+		/// <param name="stream"></param>
+		/// <param name="format"></param>
+		/// <param name="tag"></param>
+		/// <returns></returns>
+		public static ImGearMetadataTree ReadMetadata(ByteStream stream, ImGearMetadataFormats format, int tag)
+		{
+			IGByteOrder bsave= stream.GetByteOrder();
+			// NAA records are big-endian. The caller's byte order is restored in the finally block
+			// even when reading throws.
+			stream.SetByteOrder(IGByteOrder.IG_MSBFIRST);
+	
+			ImGearMetadataTree iptcRecord=null;
+			TagEntry iptcInformation = new TagEntry();
+ 
+			try
+			{
+				byte tagSign = 0;
+				int tagValue = 0;
+				int tagId = 0;
+				int i = 0;
+				int j = 0;
+				ImGearNativeDataTypes dataType;
+				ImGearMetadataTree parentNode = null;
+				
+				iptcRecord=new ImGearMetadataTree(format,tag);
+				
+				while (stream.Position < stream.Length)
+				{
+					tagSign = stream.ReadByte();
+					if (tagSign != IPTC_RECORD_START_TAG)
+					{
+						// Parsing stops at the first byte that is not the 0x1C marker. Anything
+						// after it is ignored and is not treated as an error.
+						break;  //not available NAA tag
+					}
+					iptcInformation.ReadHeader(stream);
+					// A 0 in the high bit means the two-byte field is the data length itself, from
+					// 0 to 32767.
+					if(0 == (iptcInformation.DataLength & 0x8000))
+					{
+						tagValue = iptcInformation.DataLength;
+					}
+					else
+					{
+						// If the high order bit of the size field is one, the
+						// size field is longer. The size of the size field is contained in low order 7 bits of 
+						// the original two-byte size field. The size field itself then follows this size field.
+						int sizeLength = iptcInformation.DataLength & 0x7FFF;
+						// The extended size bytes are read only when they fit strictly before the
+						// end of the stream. Otherwise tagValue keeps the value from the previous
+						// record.
+						if ((stream.Position + sizeLength) < stream.Length)
+						{
+							iptcInformation.Data=null;
+							byte[] v=stream.ReadBytes(sizeLength);
+							tagValue = 0;
+							for (j = 0; j < sizeLength && j < v.Length; j++)
+							{
+								// The extended size is big-endian. For example, the size bytes 00
+								// 01 00 00 give 65536.
+								tagValue = (tagValue << 8) + v[j];
+							}
+						}
+					}
+					
+					// This is always true on the paths shown, because a short length is at most
+					// 32767 and the extended length is built from non-negative bytes. An extended
+					// size of five or more bytes can overflow the int.
+					if (tagValue >= 0)
+					{
+						parentNode=GetRecordTree(iptcRecord, (int)iptcInformation.RecordNumber);	
+
+						// Each record's bytes are read from the stream in order, so the stream
+						// ends up positioned at the next 0x1C marker, or at the end.
+						if ((stream.Length-stream.Position) < tagValue)
+						{
+							// A length that runs past the end of the stream is clamped to the
+							// bytes that remain. For example, a declared length of 100 with 40
+							// bytes left reads 40.
+							tagValue = (int)(stream.Length-stream.Position);
+						}
+						
+						iptcInformation.Data = stream.ReadBytes(tagValue);
+						
+						// The length out-value i is never read here, because the record's actual
+						// byte count governs the decoding.
+						LookupTag(iptcInformation, out tagId, out i, out dataType);
+
+						// Variable-typed tags take their type from the data size: 1 byte becomes
+						// Byte, 2 bytes become Short, and any other size becomes Int.
+						if (dataType == ImGearNativeDataTypes.TypeVariable)
+						{
+							dataType = GetTypeByLength(iptcInformation);
+						}
+						// The leaf's format comes from its parent record tree, so leaves of
+						// different records get different IPTC formats.
+						parentNode.Children.Add(new ImGearMetadataLeaf(GetRecordFormat(parentNode), tagId, readData(iptcInformation.Data, dataType),dataType,false));
+					}
+				}
+			}
+			finally
+			{
+				stream.SetByteOrder(bsave);
+			}
+
+			return iptcRecord;
+		}
+
+		/// <summary>
+		/// Builds the NAA byte buffer containing all the records of the tree.
+		/// </summary>
+		/// <param name="tree"></param>
+		/// <returns></returns>
+		private static byte[] BuildBuffer(ImGearMetadataTree tree)
+		{
+			byte[] databuffer= new byte[0];
+			ImGearMetadataNode node=null;
+			TagEntry recordInfo=new TagEntry();
+
+			for( int i=0; i < tree.Children.Count; i++)
+			{
+				node=tree.Children[i];
+				// Only record subtrees from Envelope to Info are written. Other children and
+				// non-leaf nodes in a record are skipped.
+				if(node is ImGearMetadataTree && node.Tag>=(int)ImGearIPTCRecordTags.ENVELOPERECORD && node.Tag <=(int)ImGearIPTCRecordTags.INFORECORD)
+				{
+					ImGearMetadataNode node2=null;
+					for(int j=0;j <((ImGearMetadataTree)node).Children.Count ; j++)
+					{
+						node2=((ImGearMetadataTree)node).Children[j];
+						if(node2 is ImGearMetadataLeaf)
+						{
+							ImGearMetadataLeaf leaf=(ImGearMetadataLeaf)node2;
+                                    
+							recordInfo.Data=new byte[0];
+								
+							//Tag IPTC
+							databuffer=(byte[])ArrayHelper.CopyBuffer(databuffer, databuffer.Length+1);
+							databuffer[databuffer.Length-1]=IPTC_RECORD_START_TAG;
+							
+							//Tag Id
+							recordInfo.RecordNumber=(byte)node.Tag;
+							recordInfo.TagNumber=(byte)node2.Tag;
+
+							PrepareEntry(recordInfo,leaf.Data);
+
+							//Data Field
+							databuffer=(byte[])ArrayHelper.CopyBuffer(databuffer, databuffer.Length+4);
+							databuffer[databuffer.Length-4]=recordInfo.RecordNumber;
+							databuffer[databuffer.Length-3]=recordInfo.TagNumber;
+							// DataLength comes from setLeaf, and the extended length bytes are
+							// already at the start of rec.Data.
+							byte[] lengthBuf=ArrayHelper.ConvertFromShortArray(2, new short[1]{recordInfo.DataLength}, 0, IGByteOrder.IG_MSBFIRST) ;
+							databuffer[databuffer.Length-2]=lengthBuf[0];
+							databuffer[databuffer.Length-1]=lengthBuf[1];					
+								
+							//Data Buffer
+							databuffer=(byte[])ArrayHelper.CopyBuffer(databuffer, databuffer.Length+recordInfo.Data.Length);
+							for(int k=recordInfo.Data.Length-1, z=databuffer.Length-1;k >=0  ;k--,z--)
+							{
+								databuffer[z] = recordInfo.Data[k];
+							}
+						}
+					}
+				} 
+			}
+			return databuffer;
+		}
+
+		/// <summary>
+		/// Stores a data item in an NAA record.
+		/// </summary>
+		/// <param name="rec"></param>
+		/// <param name="data"></param>
+		private static void PrepareEntry(TagEntry rec, object data)
+		{
+
+			int tagID;
+			int length;
+			ImGearNativeDataTypes type;
+
+			LookupTag(rec, out tagID, out length, out type);
+			if (type == ImGearNativeDataTypes.TypeVariable)
+			{
+				type = GetTypeByData(rec, data);
+			}
+			setLeaf(rec, type, length, data); 
+		}
+		
+		/// <summary>
+		/// Sets NAA leaf data (in NAA binary format order).
+		/// </summary>
+		/// <param name="rec"></param>
+		/// <param name="type"></param>
+		/// <param name="numOfElements"></param>
+		/// <param name="values"></param>
+		private static void setLeaf(TagEntry rec, ImGearNativeDataTypes type, int numOfElements, object values)
+		{
+			byte[] buf = new byte[10];
+			IGByteOrder ss=IGByteOrder.IG_MSBFIRST;
+			
+			switch (type)
+			{
+				case ImGearNativeDataTypes.TypeShort:
+				case ImGearNativeDataTypes.TypeWord:
+					short[] dsValue = (short[])values;
+					buf = ArrayHelper.ConvertFromShortArray(dsValue.Length*2, dsValue, 0, ss) ;
+					break;
+				case ImGearNativeDataTypes.TypeInt:
+				case ImGearNativeDataTypes.TypeInt24:
+					int[] num2=(int[])values;
+					buf = ArrayHelper.ConvertFromIntArray(num2.Length*4, num2, 0, ss) ;
+					break;
+				case ImGearNativeDataTypes.TypeChar:
+					buf=PsdStringCodec.ConvertFromString((string)values);
+					break;
+				default:
+					buf=(byte[])values;
+					break;
+			}
+			
+			// Lengths below 33023 are stored as a plain short, so a value from 32768 to 33022 has
+			// its high bit set when read back. Larger buffers get the extended form: 1024 is
+			// placed in the size field, and a 4-byte big-endian length is put ahead of the data.
+			if(buf.Length < 33023)
+			{
+				rec.DataLength = (short)buf.Length;
+			}									
+			else
+			{
+				int[] length = new int[]{buf.Length};
+				rec.DataLength = 1024;
+				// rec.Data is reset to empty before each record in BuildBuffer, so here it becomes
+				// exactly the 4 length bytes.
+				rec.Data=(byte[])ArrayHelper.CopyBuffer(rec.Data, 4);
+				byte[] buffer=ArrayHelper.ConvertFromIntArray(4,length, 0, ss) ;
+				buffer.CopyTo(rec.Data, 0);
+			}
+
+			// The value bytes are appended after any extended length bytes already in rec.Data,
+			// filled in from the end backwards.
+			rec.Data=(byte[])ArrayHelper.CopyBuffer(rec.Data, rec.Data.Length+buf.Length);
+
+			for(int i=buf.Length-1, j=rec.Data.Length-1;i >=0  ;i--,j--)
+			{
+				rec.Data[j] = buf[i];
+			}
+		}
+
+		/// <summary>
+		/// Converts the IPTC metadata tree into the NAA byte buffer.
+		/// </summary>
+		/// <param name="tree">The tree to convert.</param>
+		/// <returns>The NAA byte buffer, or null if the tree is null.</returns>
+		public static byte[] SaveMetadata(ImGearMetadataTree tree)
+		{
+			byte[] buffer=null;
+			if(tree!=null)
+			{
+				buffer=BuildBuffer(tree);
+			}
+			return buffer;
+		}
+
+		/// <summary>
+		/// Gets the IPTC record tree from the TIFF or JPEG metadata of the head.
+		/// </summary>
+		/// <param name="head"></param>
+		/// <returns></returns>
+		internal static ImGearMetadataTree FindMetadataTree(ImGearMetadataHead head)
+		{			
+			ImGearMetadataTree ret = null;
+			System.Enum[] tagitem = null;
+			switch (head.Child.Format)
+			{
+				case ImGearMetadataFormats.TIFFTags:
+					// A TIFF tag tree holds the IPTC tree directly under the RichTIFF IPTC tag.
+					ret = ((ImGearMetadataTree)(head.Child)).Children.GetTree(ImGearTIFTagIDs.RICHTIFFIPTC);
+					break;
+
+				case ImGearMetadataFormats.TIFFHeaderMetadata:
+					 
+					Enum[] tagarray1=new Enum[]{
+												   (ImGearTIFTagIDs)ImGearMetadataFormats.TIFFTags,
+												   ImGearTIFTagIDs.RICHTIFFIPTC
+											   };
+					tagitem=tagarray1;
+					
+					ret = head.GetNode(tagitem) as ImGearMetadataTree ;
+					break;
+
+				case ImGearMetadataFormats.JPEG:
+					Enum[] tagarray2=new Enum[]{
+												ImGearJPEGTagIDs.APPLEVEL13, 
+												ImGearJPEGTagIDs.APPLEVELS2K, 
+												ImGearPHOTOSHOPTagIDs.IMAGEMETADATA	
+											   };
+					tagitem=tagarray2;
+
+					// The JPEG path is APP13, then the Photoshop resource block, then image
+					// metadata. The IPTC tree is a child of that node, with the same tag.
+					ImGearMetadataTree rettemp=(ImGearMetadataTree)head.GetNode(tagitem);
+				
+					if(rettemp!=null)
+						ret = rettemp.Children.GetTree(ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);
+
+					break;
+			}
+			return ret;						
+		}
+
+		/// <summary>
+		/// Replaces the IPTC record tree in the TIFF or JPEG metadata of the head;
+		/// a null tree only removes the existing one.
+		/// </summary>
+		/// <param name="head"></param>
+		/// <param name="tree"></param>
+		internal static void SetMetadataTree(ImGearMetadataHead head, ImGearMetadataTree tree)
+		{
+			Enum[] tagitem=null;
+			if(head.Child==null)
+			{
+				// A page without any metadata cannot take an IPTC tree. For formats other than
+				// TIFF and JPEG, nothing is changed.
+				ImGearException.ThrowError(ImGearErrorCodes	.NOT_FOUND, "This page does not have metadata.");
+			}
+			ImGearMetadataTree recMeta=(ImGearMetadataTree)(head.Child);
+			ImGearMetadataTree childrenTreeNode = null;
+			ImGearMetadataTree retmeta;
+			switch (head.Child.Format)
+			{
+				case ImGearMetadataFormats.TIFFTags:
+				case ImGearMetadataFormats.TIFFHeaderMetadata:
+					ImGearMetadataTree tagTree= null;
+					if (head.Child.Format == ImGearMetadataFormats.TIFFTags)
+						tagTree = recMeta;
+					else
+					{
+						tagTree = recMeta.Children.GetTree(ImGearMetadataFormats.TIFFTags);
+						if(tagTree ==null)
+						{
+							tagTree= new ImGearMetadataTree(ImGearMetadataFormats.TIFFTags,(int)ImGearMetadataFormats.TIFFTags);
+							recMeta.Children.Add(tagTree);
+						}
+					}
+					if(tagTree!=null)
+					{
+						// Any old IPTC copy is removed, both the RichTIFF tag and the Photoshop
+						// resource inside ImageSourceData. This keeps two differing copies from
+						// remaining.
+						tagTree.Children.Remove((int)ImGearTIFTagIDs.RICHTIFFIPTC);
+						childrenTreeNode = tagTree.Children.GetTree(ImGearTIFTagIDs.IMAGESOURCEDATA);
+						if(childrenTreeNode != null)
+							childrenTreeNode.Children.Remove((int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);
+						if(tree!=null)
+						{
+							tagTree.Children.Add(tree);
+							// The tree is retagged so that FindMetadataTree finds it through the
+							// RichTIFF IPTC tag.
+							tree.Format=ImGearMetadataFormats.TIFFTags;
+							tree.Tag=(int)ImGearTIFTagIDs.RICHTIFFIPTC;
+						}
+					}
+					break;
+
+				case ImGearMetadataFormats.JPEG:
+						tagitem=new Enum[]{ImGearJPEGTagIDs.APPLEVEL13, ImGearJPEGTagIDs.APPLEVELS2K};
+						ImGearMetadataTree photoShopRes = recMeta.Children.GetTree(tagitem);
+						if (photoShopRes != null)
+							photoShopRes.Children.Remove((int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);
+						if(tree!=null)
+						{
+							if(photoShopRes==null)
+							{
+								retmeta=recMeta.AddChild(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPEG, ImGearJPEGTagIDs.APPLEVEL13)});
+								// A new APP13 segment gets the Photoshop 3.0 signature leaf,
+								// null-terminated, before its resource subtree is added.
+								retmeta.Children.Remove((int)ImGearPHOTOSHOPTagIDs.PHOTOSHOP3);
+								retmeta.Children.AddOrdered(new ImGearMetadataLeaf(ImGearMetadataFormats.JPEG, (int)ImGearPHOTOSHOPTagIDs.PHOTOSHOP3, "Photoshop 3.0" + (char)0, ImGearNativeDataTypes.TypeChar, false));
+								photoShopRes = retmeta.AddChild(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPEG, ImGearJPEGTagIDs.APPLEVELS2K)});
+							}
+
+							ImGearMetadataTree photoshopMetaData = new ImGearMetadataTree(ImGearMetadataFormats.Photoshop,(int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);
+							// AddOrdered keeps the resource block ordered by tag. The IPTC tree is
+							// added under a fresh image-metadata node, and its tag matches that of
+							// the node.
+							photoShopRes.Children.AddOrdered(photoshopMetaData);
+							photoshopMetaData.Children.Add(tree);
+							tree.Format=ImGearMetadataFormats.Photoshop;
+							tree.Tag=(int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA;
+						}
+					break;
+			}
+		}
+	}
+}

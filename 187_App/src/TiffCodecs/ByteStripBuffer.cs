@@ -1,0 +1,35 @@
+using ImageGear.Core;
+using App.Core;
+using c;
+
+namespace TiffCodecs
+{
+	partial class ByteStripBuffer : TiffCodec.TileCodec
+	{
+		public ByteStripBuffer(ImGearDIB dib, TiffCodec.TiffHeader header, ConversionEncoder encoder)
+		{
+		    this.a = dib;
+
+		    qv = header;
+		    qy = encoder;
+
+		    this.b = header.RowsPerStrip;
+
+	    // Row size in bytes rounded to whole bytes, e.g. 100 pixels * 3 samples * 8 bits gives 300
+	    // bytes. Tiled images use the tile width instead of the image width.
+	    if(!header.Tiled)
+		qw = PixelMath.l(dib.Width * header.SamplesPerPixel *
+			     header.BitsPerSample[0],8);
+	    else
+                qw = PixelMath.l(header.TileWidth * header.SamplesPerPixel *
+			      header.BitsPerSample[0], 8);
+
+			qx = new byte[qw];
+		}
+
+		public override void Reset()		
+		{		    
+		    // nothing to do
+		}
+	}
+}

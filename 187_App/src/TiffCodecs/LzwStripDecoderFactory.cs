@@ -1,0 +1,35 @@
+using System;
+
+using ImageGear.Core;
+using ImageGear.Formats;
+using App.Core;
+using c;
+
+namespace TiffCodecs
+{
+    internal class LzwStripDecoderFactory : TiffCodec.StripCodecFactory
+    {
+        #region Creator methods
+
+        public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream, IStripDecoderHost decoder)
+        {
+            // DibBuffer targets get the planar-capable reader. Other targets are written row by
+            // row.
+            if (dib is DibBuffer)
+                return new PlanarLzwStripReader(dib, header, stream);
+            else
+                return new LzwStripReader(dib, header, stream);
+        }
+
+        #endregion //  Function Create
+
+        #region Accessors
+
+        public override TiffCodec.StripCodecType Type
+        {
+            get { return TiffCodec.StripCodecType.LZW; }
+        }
+
+        #endregion //  Property Type
+    }
+}

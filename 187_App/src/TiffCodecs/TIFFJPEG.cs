@@ -1,0 +1,548 @@
+using System;
+
+using App.Core;
+using c;
+
+using ImageGear.Core;
+using ImageGear.Formats;
+using ImageGear.Formats.TIF;
+
+namespace TiffCodecs
+{
+	internal class JpegReadCodecFactory : TiffCodec.StripCodecFactory
+	{
+		public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream, c.y decoder)
+		{
+			TiffCodec.StripCodec result = null;
+			stream.a(IGByteOrder.LSB_FIRST);
+			switch (header.Compression)
+			{
+			case ImGearTIFFCompression.JPEG:
+				result = JpegStripDecoder.SelectDecoder(dib, header, stream);
+				break;
+			case ImGearTIFFCompression.JPEG_2:
+				result = new SingleStripJpegDecoder(dib, header, stream);
+				break;
+			default:
+				ImGearException.ThrowError(ImGearErrorCodes.UNSUPPORTED_INPUT_FORMAT);
+				break;
+			}
+			return result;
+		}
+
+		public override TiffCodec.StripCodecType Type
+		{
+			get
+			{
+				return TiffCodec.StripCodecType.JPEG;
+			}
+		}
+	}
+	internal class JpegWriteCodecFactory : TiffCodec.TileCodecFactory
+	{
+		public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream, c.ColorConvertInfo convInfo, c.bd encoder)
+		{
+			return new JpegStripEncoder(dib, header, convInfo);
+		}
+
+		public override TiffCodec.StripCodecType Type
+		{
+			get
+			{
+				return TiffCodec.StripCodecType.JPEG;
+			}
+		}
+	}
+	internal abstract class JpegStripDecoder : TiffCodec.StripCodec
+	{
+		public static JpegStripDecoder SelectDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream)
+		{
+			if (header.LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT) != null || TiffCodec.IsJpegMarkerAt(stream, header.StripOffsets[0]))
+			{
+				if (header.StripOffsets.Length == 1)
+				{
+					return new SingleStripJpegDecoder(dib, header, stream);
+				}
+			}
+			if (header.JPEGInterchangeFormat > 0 && JpegStripDecoder.IsSoiAt(stream, header.JPEGInterchangeFormat))
+			{
+				return new InterchangeJpegDecoder(dib, header, stream);
+			}
+			return new SynthesizedJpegDecoder(dib, header, stream);
+		}
+
+		private static bool IsSoiAt(ByteStream stream, int offset)
+		{
+			stream.Seek((long)offset, IGSeekOrigin.SEEK_SET);
+			JPEGMarker jPEGMarker = (JPEGMarker)stream.a();
+			if (jPEGMarker == JPEGMarker.SOI)
+			{
+				stream.Seek(-2L, IGSeekOrigin.SEEK_CUR);
+				return true;
+			}
+			return false;
+		}
+	}
+	internal partial class SingleStripJpegDecoder : JpegStripDecoder
+	{
+		public SingleStripJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream)
+		{
+			this.ui = (DibBuffer)dib;
+			this.uj = header;
+			int num;
+			if (header.JPEGInterchangeFormat != 0)
+			{
+				num = header.JPEGInterchangeFormat;
+			}
+			else
+			{
+				num = header.StripOffsets[0];
+			}
+			stream.Seek((long)num, IGSeekOrigin.SEEK_SET);
+			this.uk = this.ParseHeaders(stream, header);
+			if (this.uk.JFIF != null && this.uk.SOF.nativeColorSpace != JpegFormat.JPEGNativeColorSpaces.Gray && this.uk.SOF.nativeColorSpace != JpegFormat.JPEGNativeColorSpaces.AdobeCMYK && this.uk.JpegType != JpegFormat.JPEGType.LOSSLESS)
+			{
+				this.uk.SOF.nativeColorSpace = JpegFormat.JPEGNativeColorSpaces.YCbCr;
+			}
+			if (this.uj.StripOffsets.Length > 1)
+			{
+				ImGearMetadataLeaf imGearMetadataLeaf = this.uj.LookUpTag(ImGearTIFTagIDs.ROWS_PER_STRIP);
+				if (imGearMetadataLeaf != null)
+				{
+					this.uj.RowsPerStrip = TiffCodec.ToInt(imGearMetadataLeaf.Data);
+				}
+				this.b = new DibBuffer(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
+			}
+		}
+
+		private void ReadSegments(ByteStream stream, JpegFormat.y reader)
+		{
+			JpegFormat.FormatBase item;
+			do
+			{
+				item = reader.ReadSegment(stream);
+			}
+			while (item.Marker != JPEGMarker.EOI && item.Marker != JPEGMarker.SOS);
+		}
+
+		private void ReadTables(ByteStream stream, TiffCodec.TiffHeader header, JpegFormat.y reader)
+		{
+			ImGearMetadataLeaf leaf = TiffCodec.LookUpTagLeaf(((c.__n4e07408562bedb8b60ce05c1)this.uj).a(), ImGearTIFTagIDs.JPEG_TABLES);
+			if (leaf != null && leaf.Data is Array)
+			{
+				byte[] array = leaf.Data as byte[];
+				ByteStream tableStream = ByteStream.a(array, 0, array.Length, IGStreamAccess.SA_READ);
+				tableStream.a(IGByteOrder.LSB_FIRST);
+				this.ReadSegments(tableStream, reader);
+			}
+			stream.a(IGByteOrder.LSB_FIRST);
+			this.ReadSegments(stream, reader);
+		}
+
+		public JpegFormat.y ParseHeaders(ByteStream stream, TiffCodec.TiffHeader header)
+		{
+			JpegFormat.y reader = new JpegFormat.y();
+			reader.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.JPEG, 46);
+			this.ReadTables(stream, header, reader);
+			if (reader.SOF == null)
+			{
+				ImGearException.ThrowError(ImGearErrorCodes.REQUIRED_MARKER_MISSING, "SOF segment is not present");
+			}
+			if (reader.SOF.Marker == JPEGMarker.SOF2)
+			{
+				ImGearException.ThrowError(ImGearErrorCodes.UNSUPPORTED_FORMAT_OPTIONS, "Progressive TIFF-JPEG reading is not implemented yet.");
+			}
+			if (reader.SOS == null)
+			{
+				ImGearException.ThrowError(ImGearErrorCodes.REQUIRED_MARKER_MISSING, "SOS segment is not present");
+			}
+			if (header.options.ReadJPEGasYCBCR)
+			{
+				reader.SOF.nativeColorSpace = JpegFormat.JPEGNativeColorSpaces.YCbCr;
+			}
+			else
+			{
+				switch (header.PhotoInterp)
+				{
+				case ImGearPhotoInterpretations.RGB:
+					reader.SOF.nativeColorSpace = JpegFormat.JPEGNativeColorSpaces.RGB;
+					break;
+				case ImGearPhotoInterpretations.YCBCR:
+					reader.SOF.nativeColorSpace = JpegFormat.JPEGNativeColorSpaces.YCbCr;
+					break;
+				case ImGearPhotoInterpretations.SEPARATED:
+					reader.SOF.nativeColorSpace = JpegFormat.JPEGNativeColorSpaces.AdobeCMYK;
+					break;
+				}
+			}
+			return reader;
+		}
+
+		private void ReparseStripHeader(ByteStream stream)
+		{
+			long position = stream.Position;
+			byte b = stream.ReadByte();
+			byte b2 = stream.ReadByte();
+			if (b == 255 && b2 == 216)
+			{
+				this.uk = this.ParseHeaders(stream, this.uj);
+				stream.Seek((long)this.uk.SOS.OffsetAfterHeader, IGSeekOrigin.SEEK_SET);
+				if (this.uk.JFIF != null && this.uk.SOF.nativeColorSpace != JpegFormat.JPEGNativeColorSpaces.Gray && this.uk.SOF.nativeColorSpace != JpegFormat.JPEGNativeColorSpaces.AdobeCMYK)
+				{
+					this.uk.SOF.nativeColorSpace = JpegFormat.JPEGNativeColorSpaces.YCbCr;
+					return;
+				}
+			}
+			else
+			{
+				stream.Seek(position, IGSeekOrigin.SEEK_SET);
+			}
+		}
+
+		public override int LoadStrip(ByteStream stream, int startRow, int plane)
+		{
+			int num = Math.Min(this.uj.RowsPerStrip, this.ui.Height - startRow);
+			if (num == 0)
+			{
+				return startRow;
+			}
+			if (this.b != null)
+			{
+				this.ReparseStripHeader(stream);
+				JpegFormat.c(this.b, stream, this.uk);
+				ImGearArrayRef raster = this.b.GetRaster(0);
+				byte[] array = (byte[])raster.Content;
+				ImGearArrayRef raster2 = this.ui.GetRaster(startRow);
+				byte[] array2 = (byte[])raster2.Content;
+				int num2 = this.ui.ct() * num;
+				System.Array.Copy(array, 0, array2, raster2.Offset, num2);
+			}
+			else
+			{
+				stream.Seek((long)this.uk.SOS.OffsetAfterHeader, IGSeekOrigin.SEEK_SET);
+				JpegFormat.c(this.ui, stream, this.uk);
+			}
+			return startRow + num;
+		}
+	}
+	internal partial class InterchangeJpegDecoder : JpegStripDecoder
+	{
+		public InterchangeJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream)
+		{
+			this.ul = (DibBuffer)dib;
+			this.um = header;
+			this.un = this.SeekAndParseHeaders(stream, header);
+			if (this.un.SOF == null)
+			{
+				ImGearException.ThrowError(ImGearErrorCodes.REQUIRED_MARKER_MISSING, "SOF segment is not present");
+			}
+			if (this.un.SOF.Marker == JPEGMarker.SOF2)
+			{
+				ImGearException.ThrowError(ImGearErrorCodes.UNSUPPORTED_FORMAT_OPTIONS, "Progressive TIFF-JPEG reading is not implemented yet.");
+			}
+			if (this.un.SOS == null)
+			{
+				ImGearException.ThrowError(ImGearErrorCodes.REQUIRED_MARKER_MISSING, "SOS segment is not present");
+			}
+			ImGearMetadataLeaf imGearMetadataLeaf = this.um.LookUpTag(ImGearTIFTagIDs.ROWS_PER_STRIP);
+			if (imGearMetadataLeaf != null)
+			{
+				this.um.RowsPerStrip = TiffCodec.ToInt(imGearMetadataLeaf.Data);
+			}
+			this.b = new DibBuffer(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
+		}
+
+		public override int LoadStrip(ByteStream stream, int startRow, int plane)
+		{
+			int num = Math.Min(this.um.RowsPerStrip, this.ul.Height - startRow);
+			if (num == 0)
+			{
+				return startRow;
+			}
+			if (startRow == 0)
+			{
+				byte[] array = new byte[]
+				{
+					228,
+					157,
+					7,
+					0,
+					228,
+					157,
+					7,
+					0
+				};
+				byte[] array2 = stream.c(array.Length);
+				bool flag = true;
+				for (int i = 0; i < array.Length; i++)
+				{
+					flag &= (array[i] == array2[i]);
+				}
+				if (!flag)
+				{
+					stream.Seek((long)(-(long)array.Length), IGSeekOrigin.SEEK_CUR);
+				}
+				stream.Seek((long)this.un.SOS.OffsetAfterHeader, IGSeekOrigin.SEEK_SET);
+			}
+			JpegFormat.c(this.b, stream, this.un);
+			ImGearArrayRef raster = this.b.GetRaster(0);
+			byte[] array3 = (byte[])raster.Content;
+			ImGearArrayRef raster2 = this.ul.GetRaster(startRow);
+			byte[] array4 = (byte[])raster2.Content;
+			int num2 = this.ul.ct() * num;
+			System.Array.Copy(array3, 0, array4, raster2.Offset, num2);
+			return startRow + num;
+		}
+
+		private JpegFormat.y ReadHeaders(ByteStream stream, int stripOffset)
+		{
+			stream.a(IGByteOrder.LSB_FIRST);
+			JpegFormat.y reader = new JpegFormat.y();
+			reader.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.JPEG, 46);
+			reader.ReadSOI(stream);
+			JpegFormat.FormatBase item;
+			do
+			{
+				item = reader.ReadSegment(stream);
+			}
+			while (item.Marker != JPEGMarker.EOI && item.Marker != JPEGMarker.SOS);
+			if (reader.SOS == null)
+			{
+				stream.Seek((long)stripOffset, IGSeekOrigin.SEEK_SET);
+				item = reader.ReadSegment(stream);
+			}
+			return reader;
+		}
+
+		public JpegFormat.y SeekAndParseHeaders(ByteStream stream, TiffCodec.TiffHeader header)
+		{
+			stream.Seek((long)header.JPEGInterchangeFormat, IGSeekOrigin.SEEK_SET);
+			new JpegFormat();
+			return this.ReadHeaders(stream, header.StripOffsets[0]);
+		}
+	}
+	internal partial class SynthesizedJpegDecoder : JpegStripDecoder
+	{
+		public SynthesizedJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream)
+		{
+			this.uo = (DibBuffer)dib;
+			this.up = header;
+			this.uq = this.SynthesizeHeaders(stream, header);
+			if (this.up.StripOffsets.Length > 1)
+			{
+				this.b = new DibBuffer(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
+			}
+		}
+
+		public override int LoadStrip(ByteStream stream, int startRow, int plane)
+		{
+			int num = Math.Min(this.up.RowsPerStrip, this.uo.Height - startRow);
+			if (num == 0)
+			{
+				return startRow;
+			}
+			if (startRow > 0)
+			{
+				JpegFormat.c(this.b, stream, this.uq);
+				ImGearArrayRef raster = this.b.GetRaster(0);
+				byte[] array = (byte[])raster.Content;
+				ImGearArrayRef raster2 = this.uo.GetRaster(startRow);
+				byte[] array2 = (byte[])raster2.Content;
+				int num2 = this.uo.ct() * num;
+				System.Array.Copy(array, 0, array2, raster2.Offset, num2);
+			}
+			else
+			{
+				byte[] array3 = new byte[]
+				{
+					228,
+					157,
+					7,
+					0,
+					228,
+					157,
+					7,
+					0
+				};
+				byte[] array4 = stream.c(array3.Length);
+				bool flag = true;
+				for (int i = 0; i < array3.Length; i++)
+				{
+					flag &= (array3[i] == array4[i]);
+				}
+				if (!flag)
+				{
+					stream.Seek((long)(-(long)array3.Length), IGSeekOrigin.SEEK_CUR);
+				}
+				JpegFormat.c(this.uo, stream, this.uq);
+			}
+			return startRow + num;
+		}
+
+		public JpegFormat.y SynthesizeHeaders(ByteStream stream, TiffCodec.TiffHeader header)
+		{
+			JpegFormat.y reader = new JpegFormat.y();
+			JpegFormat.ad.FrameComponent[] array = new JpegFormat.ad.FrameComponent[this.up.SamplesPerPixel];
+			int num = 1;
+			int num2 = 1;
+			ImGearMetadataLeaf imGearMetadataLeaf = this.up.LookUpTag(ImGearTIFTagIDs.YCBCR_SUBSAMPLING);
+			if (imGearMetadataLeaf != null)
+			{
+				int[] array2 = TiffCodec.ToIntArray(imGearMetadataLeaf.Data);
+				if (array2 != null && array2.Length >= 2)
+				{
+					num = array2[0];
+					num2 = array2[1];
+				}
+			}
+			for (int i = 0; i < this.up.SamplesPerPixel; i++)
+			{
+				array[i].ComponentID = (byte)(i + 1);
+				if (i == 0)
+				{
+					array[i].HVSamplingFactors = JpegFormat.ad.FrameComponent.BuildHVSampling(num, num2);
+				}
+				else
+				{
+					array[i].HVSamplingFactors = JpegFormat.ad.FrameComponent.BuildHVSampling(1, 1);
+				}
+				array[i].QuantTableSelector = (byte)i;
+			}
+			reader.SOF = new JpegFormat.ad(JPEGMarker.SOF0, 0, (byte)this.up.BitsPerSample[0], (ushort)this.up.Height, (ushort)this.up.Width, array);
+			imGearMetadataLeaf = this.up.LookUpTag(ImGearTIFTagIDs.JPEG_Q_TABLES);
+			if (imGearMetadataLeaf != null)
+			{
+				int[] array3 = TiffCodec.ToIntArray(imGearMetadataLeaf.Data);
+				if (array3 != null)
+				{
+					int[][] array4 = new int[array3.Length][];
+					for (int j = 0; j < array3.Length; j++)
+					{
+						array4[j] = new int[64];
+						stream.Seek((long)array3[j], IGSeekOrigin.SEEK_SET);
+						for (int k = 0; k < 64; k++)
+						{
+							array4[j][k] = stream.ReadByte();
+						}
+					}
+					reader.DQT = new JpegFormat.ag(array4);
+				}
+			}
+			int[] array5 = null;
+			int[] array6 = null;
+			JpegFormat.ae.af[] array7 = null;
+			JpegFormat.ae.af[] array8 = null;
+			imGearMetadataLeaf = this.up.LookUpTag(ImGearTIFTagIDs.JPEG_DC_TABLES);
+			if (imGearMetadataLeaf != null)
+			{
+				array5 = TiffCodec.ToIntArray(imGearMetadataLeaf.Data);
+				if (array5 != null)
+				{
+					array7 = this.ReadHuffmanTables(stream, array5, 0);
+				}
+			}
+			imGearMetadataLeaf = this.up.LookUpTag(ImGearTIFTagIDs.JPEG_AC_TABLES);
+			if (imGearMetadataLeaf != null)
+			{
+				array6 = TiffCodec.ToIntArray(imGearMetadataLeaf.Data);
+				if (array6 != null)
+				{
+					array8 = this.ReadHuffmanTables(stream, array6, 1);
+				}
+			}
+			reader.DHT = new JpegFormat.ae(array7, array8);
+			imGearMetadataLeaf = this.up.LookUpTag(ImGearTIFTagIDs.RESTART_INTERVAL);
+			if (imGearMetadataLeaf != null)
+			{
+				int restartInterval = TiffCodec.ToInt(imGearMetadataLeaf);
+				reader.DRI = new JpegFormat.aj(JPEGMarker.DRI, 0, (ushort)restartInterval);
+			}
+			int samplesPerPixel = this.up.SamplesPerPixel;
+			JpegFormat.ai.a[] array9 = new JpegFormat.ai.a[samplesPerPixel];
+			for (int l = 0; l < samplesPerPixel; l++)
+			{
+				array9[l] = new JpegFormat.ai.a();
+				array9[l].Selector = (byte)(l + 1);
+				array9[l].DC_AC = JpegFormat.ai.a.BuildDCAC(l, l);
+			}
+			reader.SOS = new JpegFormat.ai(array9, 0, 63, 0);
+			return reader;
+		}
+
+		private JpegFormat.ae.af[] ReadHuffmanTables(ByteStream stream, int[] offsets, byte tableClass)
+		{
+			JpegFormat.ae.af[] array = new JpegFormat.ae.af[offsets.Length];
+			for (int i = 0; i < offsets.Length; i++)
+			{
+				stream.Seek((long)offsets[i], IGSeekOrigin.SEEK_SET);
+				array[i] = JpegFormat.ae.ReadTable(stream, tableClass, i);
+			}
+			return array;
+		}
+	}
+	internal partial class JpegStripEncoder : TiffCodec.TileCodec
+	{
+		private void WriteJpegStrip(ImGearRasterPage page, ByteStream stream, ColorConvertInfo convInfo)
+		{
+			if (convInfo == null)
+			{
+				ImGearException.ThrowError(ImGearErrorCodes.INCOMPATIBLE_DATA_FORMAT, "The image is incompatible with the output format and/or compression.", 46, 0);
+			}
+			IGByteOrder iGColorOrder = stream.a();
+			stream.a(IGByteOrder.LSB_FIRST);
+			this.uw = new JpegFormat.y();
+			this.uw.InitFieldsFromPage(page, convInfo, this.uu);
+			stream.__nef2d127de37b942baad06145((ushort)JPEGMarker.SOI);
+			JpegFormat.a(this.uw, stream, (ImGearMetadataHead)null);
+			if (this.us.Compression == ImGearTIFFCompression.JPEG)
+			{
+				this.us.StripOffsets[0] = (int)stream.Position;
+			}
+			JpegFormat.a(this.uw, stream, this.ut);
+			stream.__nef2d127de37b942baad06145((ushort)JPEGMarker.EOI);
+			stream.a(iGColorOrder);
+		}
+
+		private void EncodeBuffer(ByteStream stream)
+		{
+			ImGearRasterPage imGearRasterPage = new ImGearRasterPage();
+			((ImGearPage)imGearRasterPage).a(this.ut);
+			using (ColorConvertInfo convInfo = JpegFormat.a(imGearRasterPage, this.uu, true, (ImGearSaveOptions)null))
+			{
+				this.WriteJpegStrip(imGearRasterPage, stream, convInfo);
+			}
+		}
+
+		public override void Reset()
+		{
+		}
+
+		public override int SaveTile(ByteStream stream, int startRow, int xStart, int xCount, int plane)
+		{
+			int num = startRow;
+			ImGearArrayRef raster;
+			ImGearArrayRef imGearArrayRef = this.ut.GetRaster(0);
+			int num2 = 0;
+			IGByteOrder iGColorOrder = stream.a();
+			long position = stream.Position;
+			for (int i = 0; i < this.uv; i++)
+			{
+				if (num < this.ur.Height)
+				{
+					imGearArrayRef = this.ut.GetRaster(i);
+					raster = this.us.ConvInfo.a(this.ur, startRow + i, this.us.ConvInfo);
+					num2 = raster.Offset + xStart * this.us.SamplesPerPixel;
+					System.Array.Copy(raster.Content, num2, imGearArrayRef.Content, imGearArrayRef.Offset, xCount * this.us.SamplesPerPixel);
+				}
+				num++;
+			}
+			this.EncodeBuffer(stream);
+			if (this.us.Compression == ImGearTIFFCompression.JPEG)
+			{
+				this.us.UpdateJPEGTags(this.uw, position, stream.Position - position);
+			}
+			stream.a(iGColorOrder);
+			return num;
+		}
+	}
+}

@@ -1,0 +1,20 @@
+using App.Core;
+
+using c;
+
+using ImageGear.Core;
+
+namespace TiffCodecs {
+internal class DeflateStripDecoderFactory : TiffCodec.StripCodecFactory {
+ public override TiffCodec.StripCodecType Type {
+  get { return TiffCodec.StripCodecType.Deflate; }
+ }
+
+ /// <summary>
+ /// The host argument is ignored; every strip is read by a new DeflateStripDecoder.
+ /// </summary>
+ public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream, DecoderHost decoder) {
+  return new DeflateStripDecoder(dib, header, stream);
+ }
+}
+}

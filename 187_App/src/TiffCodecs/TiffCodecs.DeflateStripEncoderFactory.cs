@@ -1,0 +1,19 @@
+using App.Core;
+
+using c;
+
+using ImageGear.Core;
+
+namespace TiffCodecs {
+internal class DeflateStripEncoderFactory : TiffCodec.TileCodecFactory {
+ public override TiffCodec.StripCodecType Type {
+  get { return TiffCodec.StripCodecType.Deflate; }
+ }
+
+ public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream, ColorConvertInfo convInfo, RowEncoderHost encoder) {
+  // Rows are always handed to the deflate encoder through an uncompressed row encoder, whatever
+  // encoder host is passed.
+  return new DeflateStripEncoder(dib, header, new TiffCodec.UncompressedRowEncoder(), convInfo);
+ }
+}
+}

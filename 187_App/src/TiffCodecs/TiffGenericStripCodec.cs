@@ -1,0 +1,42 @@
+using System;
+using ImageGear.Core;
+using ImageGear.Formats;
+using App.Core;
+using c;
+
+namespace TiffCodecs {
+	internal partial class TiffGenericStripCodec : TiffCodec.StripCodec	{
+		public TiffGenericStripCodec(ImGearDIB dib, TiffCodec.TiffHeader header,
+			RowDecoder decoder) {
+			this.dib = (DibRowWriter)dib;
+			this.header = header;
+			this.decoder = decoder;
+			rowsPerStrip = header.RowsPerStrip;
+
+			rowSize = PixelConverter.CreateRow(dib.Width); 
+			bitArray = (byte[])(Array)TiffCodec.CreateStripBuffer(this.dib,
+				header.TileWidth, header.BitsPerSample[0],
+				header.SamplesPerPixel, false);
+
+		}
+
+		public override int LoadStrip(ByteStream stream, int startRow, int plane) {
+
+			int size = bitArray.Length;
+			int i = startRow;
+			for(int j = 0; j < rowsPerStrip &&
+				i < dib.Height; j++, i++) {
+
+				decoder.ReadAndDecodeRow(stream, bitArray, 0, size);
+
+				TiffCodec.InvertAndReverseFillOrder(header, bitArray, 0, size);
+
+				PixelConverter.ConvertRow(bitArray, 0, rowSize, dib.Width);
+
+				dib.pBitLines[i] = PixelConverter.CreateRow(rowSize);
+
+			}
+			return i;
+		}
+	}
+}

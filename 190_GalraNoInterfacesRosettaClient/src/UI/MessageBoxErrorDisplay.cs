@@ -1,0 +1,16 @@
+using GalraNo.Interfaces.Common.Remoting.UI;
+using System.Windows.Forms;
+
+namespace GalraNo.Interfaces.RosettaClient.UI
+{
+    public class MessageBoxErrorDisplay : IErrorDisplay
+    {
+        /// <summary>
+        /// Blocks until the user clicks OK.
+        /// </summary>
+        public void ShowError(string title, string description)
+        {
+            MessageBox.Show(title, description, MessageBoxButtons.OK);
+        }
+    }
+}

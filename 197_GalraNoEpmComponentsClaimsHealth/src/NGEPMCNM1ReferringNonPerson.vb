@@ -1,0 +1,231 @@
+''' <summary>
+''' Organization form of the referring or primary care provider name segment. NM102 is fixed at
+''' "2", and the person name fields NM104 through NM107 always read empty.
+''' </summary>
+Public Class NGEPMCNM1ReferringNonPerson
+    Implements _NGEPMINM1Segment
+
+    Private msOrganizationName As String
+    Private msIDCode As String
+    Private meIDCodeQual As GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1.NGEPMCNM1Segments.IDCodeQualifier1Constants
+    Private meEntityIDCode As GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1.NGEPMCNM1Segments.EntityIDCodeConstants
+    Private mbRequired As Boolean
+    Private mobjSegParent As GalraNo.Epm.Components.Claims.SegmentParent.NGEPMISegmentParent
+
+    Public Property Required As Boolean
+        Get
+            Return mbRequired
+        End Get
+        Set(value As Boolean)
+            ' Each assignment of True calls IncrementSegmentCount again. Setting True twice
+            ' therefore raises the parent's count by 2, and a later False does not lower it.
+            mbRequired = value
+            If mbRequired = True Then
+                ' SegmentParent must be assigned before Required is set to True, because this
+                ' call goes through mobjSegParent.
+                mobjSegParent.IncrementSegmentCount()
+            End If
+        End Set
+    End Property
+
+    Public Property SegmentParent() As GalraNo.Epm.Components.Claims.SegmentParent.NGEPMISegmentParent
+        Get
+            Return mobjSegParent
+        End Get
+        Set(value As GalraNo.Epm.Components.Claims.SegmentParent.NGEPMISegmentParent)
+            mobjSegParent = value
+        End Set
+    End Property
+
+    Public Property EntityIDCode() As NGEPMCNM1Segments.EntityIDCodeConstants
+        Get
+            Return meEntityIDCode
+        End Get
+        Set(value As NGEPMCNM1Segments.EntityIDCodeConstants)
+            meEntityIDCode = value
+        End Set
+    End Property
+
+    Public ReadOnly Property EntityTypeQualifier() As String
+        Get
+            Return "2"
+        End Get
+    End Property
+
+    Public Property IDCode() As String
+        Get
+            Return msIDCode
+        End Get
+        Set(value As String)
+            msIDCode = value
+        End Set
+    End Property
+
+    Public Property IDCodeQualifier() As NGEPMCNM1Segments.IDCodeQualifier1Constants
+        Get
+            Return meIDCodeQual
+        End Get
+        Set(value As NGEPMCNM1Segments.IDCodeQualifier1Constants)
+            meIDCodeQual = value
+        End Set
+    End Property
+
+    Public Property OrganizationName() As String
+        Get
+            Return msOrganizationName
+        End Get
+        Set(value As String)
+            msOrganizationName = value
+        End Set
+    End Property
+
+    Property NM101 As String Implements _NGEPMINM1Segment.NM101
+        Get
+            ' Only the referring and primary care codes produce text. Any other EntityIDCode
+            ' value gives an empty NM101.
+            Select Case EntityIDCode
+                Case NGEPMCNM1Segments.EntityIDCodeConstants.mmEntityIDCodeReferring
+                    NM101 = "DN"
+                Case NGEPMCNM1Segments.EntityIDCodeConstants.mmEntityIDCodePCP
+                    NM101 = "P3"
+                Case Else
+                    NM101 = String.Empty
+            End Select
+        End Get
+        Set(value As String)
+
+            ' Values other than "DN" and "P3" are ignored and leave EntityIDCode unchanged.
+            ' Writing "XY" and then reading NM101 returns the earlier code.
+            Select Case value
+                Case "DN"
+                    EntityIDCode = NGEPMCNM1Segments.EntityIDCodeConstants.mmEntityIDCodeReferring
+
+                Case "P3"
+                    EntityIDCode = NGEPMCNM1Segments.EntityIDCodeConstants.mmEntityIDCodePCP
+
+            End Select
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Read-only, because the entity type follows from the class and not from data.
+    ''' </summary>
+    ReadOnly Property NM102 As String Implements _NGEPMINM1Segment.NM102
+        Get
+            NM102 = EntityTypeQualifier
+        End Get
+    End Property
+
+    Property NM103 As String Implements _NGEPMINM1Segment.NM103
+        Get
+            NM103 = OrganizationName
+        End Get
+        Set(value As String)
+            OrganizationName = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' NM104 through NM107 read as empty, and values written to them are discarded.
+    ''' </summary>
+    Property NM104 As String Implements _NGEPMINM1Segment.NM104
+        Get
+            NM104 = String.Empty
+        End Get
+        Set(value As String)
+
+        End Set
+    End Property
+
+    Property NM105 As String Implements _NGEPMINM1Segment.NM105
+        Get
+            NM105 = String.Empty
+        End Get
+        Set(value As String)
+
+        End Set
+    End Property
+
+    Property NM106 As String Implements _NGEPMINM1Segment.NM106
+        Get
+            NM106 = String.Empty
+        End Get
+        Set(value As String)
+
+        End Set
+    End Property
+
+    Property NM107 As String Implements _NGEPMINM1Segment.NM107
+        Get
+            NM107 = String.Empty
+        End Get
+        Set(value As String)
+
+        End Set
+    End Property
+
+    Property NM108 As String Implements _NGEPMINM1Segment.NM108
+        Get
+            ' None gives Nothing, while an enum value not listed here gives String.Empty.
+            ' Callers that test for Nothing will see these two cases differently.
+            Select Case IDCodeQualifier
+                Case NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1EmployerIDNum
+                    NM108 = "24"
+                Case NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1SSNum
+                    NM108 = "34"
+                Case NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1HealthCareFANPID
+                    NM108 = "XX"
+                Case NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1None
+                    NM108 = Nothing
+                Case Else
+                    NM108 = String.Empty
+            End Select
+        End Get
+        Set(value As String)
+            ' Any unrecognised text, including an empty string, maps to None. Writing "" and
+            ' reading back therefore returns Nothing rather than "".
+            Select Case value
+                Case "24"
+                    IDCodeQualifier = NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1EmployerIDNum
+                Case "34"
+                    IDCodeQualifier = NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1SSNum
+                Case "XX"
+                    IDCodeQualifier = NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1HealthCareFANPID
+                Case Else
+                    IDCodeQualifier = NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1None
+            End Select
+        End Set
+    End Property
+
+    Property NM109 As String Implements _NGEPMINM1Segment.NM109
+        Get
+            NM109 = IDCode
+        End Get
+        Set(value As String)
+            IDCode = value
+        End Set
+    End Property
+
+    Public ReadOnly Property _NGEPMINM1Segment_Item(ByVal sFieldDelimiter As String) As String
+        Get
+            ' Passes this object and the caller's delimiter to SuppressPrintFields to build
+            ' the segment text.
+            _NGEPMINM1Segment_Item = SuppressPrintFields(Me, sFieldDelimiter)
+        End Get
+    End Property
+
+    Property _NGEPMINM1Segment_Required() As Boolean
+        Get
+            _NGEPMINM1Segment_Required = Required
+        End Get
+        Set(value As Boolean)
+            Required = value
+        End Set
+    End Property
+
+    Public ReadOnly Property _NGEPMINM1Segment_SegName() As String Implements _NGEPMINM1Segment.SegName
+        Get
+            _NGEPMINM1Segment_SegName = "NM1"
+        End Get
+    End Property
+End Class

@@ -1,0 +1,212 @@
+Option Strict On
+Option Explicit On
+Imports GalraNo.Epm.Components.Claims.SegmentParent
+Imports GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1.modNM1Segment
+''' <summary>
+''' Service provider sent as a non-person. NM101 is always "QB" and NM102 always "2". No name is
+''' kept, so NM103 through NM107 are always empty and only NM108 and NM109 carry data.
+''' </summary>
+Public Class NGEPMCNM1SvcProvNonPerson
+    Implements _NGEPMINM1Segment
+
+    Private meIDCodeQual As NGEPMCNM1Segments.IDCodeQualifier1Constants
+    Private msIDCode As String
+
+
+    Private mbRequired As Boolean
+    Private mobjSegParent As NGEPMISegmentParent
+
+#Region " NM1 Segment Properties "
+
+    ''' <summary>
+    ''' Setting this to True adds one to the parent's segment count, so SegmentParent must be set
+    ''' first or the call fails on a null reference. Each True adds again, and False does not take
+    ''' the count back.
+    ''' </summary>
+    Public Property Required() As Boolean
+        Set(ByVal Value As Boolean)
+            Me.mbRequired = Value
+
+            If Me.mbRequired Then
+                mobjSegParent.IncrementSegmentCount()
+            End If
+        End Set
+        Get
+            Return Me.mbRequired
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Must be assigned before Required is set to True.
+    ''' </summary>
+    Public Property SegmentParent() As NGEPMISegmentParent
+        Set(ByVal Value As NGEPMISegmentParent)
+            Me.mobjSegParent = Value
+        End Set
+        Get
+            Return Me.mobjSegParent
+        End Get
+    End Property
+    Public ReadOnly Property EntityIDCode() As String
+        Get
+            Return "QB"
+        End Get
+    End Property
+    Public ReadOnly Property EntityTypeQualifier() As String
+        Get
+            Return "2"
+        End Get
+    End Property
+    Public Property IDCodeQualifier() As NGEPMCNM1Segments.IDCodeQualifier1Constants
+        Get
+            Return (Me.meIDCodeQual)
+        End Get
+        Set(ByVal Value As NGEPMCNM1Segments.IDCodeQualifier1Constants)
+            Me.meIDCodeQual = Value
+        End Set
+    End Property
+    Public Property IDCode() As String
+        Get
+            Return Me.msIDCode
+        End Get
+        Set(ByVal Value As String)
+            Me.msIDCode = Value
+        End Set
+    End Property
+
+#End Region
+
+#Region " _NGEPMINM1Segment Interface Implimentation "
+
+    ''' <summary>
+    ''' Writes are ignored; reads always give "QB".
+    ''' </summary>
+    Private Property _NGEPMINM1Segment_NM101() As String Implements _NGEPMINM1Segment.NM101
+        Get
+            Return EntityIDCode
+        End Get
+        Set(ByVal Value As String)
+            'do nothing because NM101 is readonly
+        End Set
+    End Property
+    Private ReadOnly Property _NGEPMINM1Segment_NM102() As String Implements _NGEPMINM1Segment.NM102
+        Get
+            Return EntityTypeQualifier
+        End Get
+    End Property
+    ''' <summary>
+    ''' No organisation name is stored, so a name written here is lost and reads give an empty
+    ''' string.
+    ''' </summary>
+    Private Property _NGEPMINM1Segment_NM103() As String Implements _NGEPMINM1Segment.NM103
+        Get
+            Return String.Empty
+        End Get
+        Set(ByVal Value As String)
+            'Do nothing
+        End Set
+    End Property
+    Private Property _NGEPMINM1Segment_NM104() As String Implements _NGEPMINM1Segment.NM104
+        Get
+            Return String.Empty
+        End Get
+        Set(ByVal Value As String)
+            'Do nothing
+        End Set
+    End Property
+    Private Property _NGEPMINM1Segment_NM105() As String Implements _NGEPMINM1Segment.NM105
+        Get
+            Return String.Empty
+        End Get
+        Set(ByVal Value As String)
+            'Do nothing
+        End Set
+    End Property
+    Private Property _NGEPMINM1Segment_NM106() As String Implements _NGEPMINM1Segment.NM106
+        Get
+            Return String.Empty
+        End Get
+        Set(ByVal Value As String)
+            'Do nothing
+        End Set
+    End Property
+    Private Property _NGEPMINM1Segment_NM107() As String Implements _NGEPMINM1Segment.NM107
+        Get
+            Return String.Empty
+        End Get
+        Set(ByVal Value As String)
+            'Do nothing
+        End Set
+    End Property
+    ''' <summary>
+    ''' None gives Nothing, while a value outside the listed members gives an empty string. Both
+    ''' count as no qualifier but are not the same value.
+    ''' </summary>
+    Private Property _NGEPMINM1Segment_NM108() As String Implements _NGEPMINM1Segment.NM108
+        Get
+            Select Case Me.IDCodeQualifier
+                Case NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1EmployerIDNum
+                    Return "24"
+                Case NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1SSNum
+                    Return "34"
+                Case NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1HealthCareFANPID
+                    Return "XX"
+                Case NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1None
+                    Return Nothing
+                Case Else
+                    Return String.Empty
+            End Select
+        End Get
+        Set(ByVal Value As String)
+            ' Codes other than "24", "34" and "XX", Nothing included, set the qualifier to None.
+            ' Reading NM108 back then gives Nothing.
+            Select Case Value
+                Case "24"
+                    Me.IDCodeQualifier = NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1EmployerIDNum
+                Case "34"
+                    Me.IDCodeQualifier = NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1SSNum
+                Case "XX"
+                    Me.IDCodeQualifier = NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1HealthCareFANPID
+                Case Else
+                    Me.IDCodeQualifier = NGEPMCNM1Segments.IDCodeQualifier1Constants.NGEPMIDCodeQual1None
+            End Select
+        End Set
+    End Property
+    ''' <summary>
+    ''' Passed through as is; nothing checks it against the qualifier.
+    ''' </summary>
+    Private Property _NGEPMINM1Segment_NM109() As String Implements _NGEPMINM1Segment.NM109
+        Get
+            Return Me.IDCode
+        End Get
+        Set(ByVal Value As String)
+            Me.IDCode = Value
+        End Set
+    End Property
+    Private ReadOnly Property _NGEPMINM1Segment_PrintSegment(ByVal sFieldDelimiter As String) As String
+        Get
+            Return SuppressPrintFields(Me, sFieldDelimiter)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Goes through the public Required, so setting True here also raises the parent's segment
+    ''' count.
+    ''' </summary>
+    Private Property _NGEPMINM1Segment_Required() As Boolean
+        Get
+            Return Me.Required
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.Required = Value
+        End Set
+    End Property
+    Private ReadOnly Property _NGEPMINM1Segment_SegName() As String Implements _NGEPMINM1Segment.SegName
+        Get
+            Return "NM1"
+        End Get
+    End Property
+
+#End Region
+
+End Class

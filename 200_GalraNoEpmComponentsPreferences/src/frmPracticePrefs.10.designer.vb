@@ -1,0 +1,67 @@
+Partial Class frmPracticePrefs
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
+#Region "Windows Form Designer generated code "
+	Public WithEvents chkDefDetails As System.Windows.Forms.CheckBox
+	Public WithEvents _lblLabel_9 As System.Windows.Forms.Label
+	Public WithEvents fraDefLastVisitInfo As System.Windows.Forms.GroupBox
+	Public WithEvents _chkVisitReqPhys_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkVisitReqPhys_1 As System.Windows.Forms.CheckBox
+	Public WithEvents chkBillHold As System.Windows.Forms.CheckBox
+	Public WithEvents _chkVisitReqPhys_2 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkVisitProvider_3 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkVisitProvider_2 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkVisitProvider_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkVisitProvider_1 As System.Windows.Forms.CheckBox
+	Public WithEvents fraVisitProviders As System.Windows.Forms.GroupBox
+	Public WithEvents _spnData_10 As GalraNo.Epm.Components.UI.MITAREXSpinner
+	Public WithEvents cboPatType As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents _lblInfo_8 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_26 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_25 As System.Windows.Forms.Label
+	Public WithEvents _vsePracPref_9 As GalraNo.Epm.Components.UI.MITAREXTabPage
+	Public WithEvents txtDocuScanAgent As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+	Public WithEvents _lblLabel_82 As System.Windows.Forms.Label
+	Public WithEvents _fraReports_1 As System.Windows.Forms.GroupBox
+	Public WithEvents lstRptSvrRpts As GalraNo.Epm.Components.ListBox.MITAREXListBox
+	Public WithEvents _lblLabel_57 As System.Windows.Forms.Label
+	Public WithEvents _fraReports_0 As System.Windows.Forms.GroupBox
+	Public WithEvents chkRepLineWrap As System.Windows.Forms.CheckBox
+	Public WithEvents _vsePracPref_10 As GalraNo.Epm.Components.UI.MITAREXTabPage
+	Public WithEvents _sprAutoFlow_0 As GalraNo.Epm.Components.UI.MITAREXSpread
+	Public WithEvents _sprAutoFlow_1 As GalraNo.Epm.Components.UI.MITAREXSpread
+	Public WithEvents _lblLabel_72 As System.Windows.Forms.Label
+	Public WithEvents _lblLabel_71 As System.Windows.Forms.Label
+	Public WithEvents _vsePracPref_11 As GalraNo.Epm.Components.UI.MITAREXTabPage
+	Public WithEvents _chkAlerts_21 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkAlerts_20 As System.Windows.Forms.CheckBox
+	Public WithEvents _lblAlerts_7 As System.Windows.Forms.Label
+	Public WithEvents _Line1_0 As GalraNo.Epm.Components.UI.MITAREXLine
+	Public WithEvents _fraAlerts_4 As System.Windows.Forms.GroupBox
+	Public WithEvents _chkAlerts_18 As System.Windows.Forms.CheckBox
+	Public WithEvents chkWaitList As System.Windows.Forms.CheckBox
+	Public WithEvents chkRecallPlan As System.Windows.Forms.CheckBox
+	Public WithEvents chkCancelAppts As System.Windows.Forms.CheckBox
+	Public WithEvents chkFutureAppts As System.Windows.Forms.CheckBox
+	Public WithEvents _spnData_11 As GalraNo.Epm.Components.UI.MITAREXSpinner
+	Public WithEvents _lblAlerts_5 As System.Windows.Forms.Label
+	Public WithEvents _Line1_27 As GalraNo.Epm.Components.UI.MITAREXLine
+	Public WithEvents _Line1_26 As GalraNo.Epm.Components.UI.MITAREXLine
+	Public WithEvents _lblAlerts_6 As System.Windows.Forms.Label
+	Public WithEvents _fraAlerts_3 As System.Windows.Forms.GroupBox
+	Public WithEvents _chkAlerts_16 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkAlerts_17 As System.Windows.Forms.CheckBox
+	Public WithEvents _lblAlerts_4 As System.Windows.Forms.Label
+	Public WithEvents _Line1_25 As GalraNo.Epm.Components.UI.MITAREXLine
+	Public WithEvents _Line1_24 As GalraNo.Epm.Components.UI.MITAREXLine
+	Public WithEvents _fraAlerts_2 As System.Windows.Forms.GroupBox
+	Public WithEvents _chkAlerts_22 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkAlerts_15 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkAlerts_13 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkAlerts_12 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkAlerts_11 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkAlerts_10 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkAlerts_14 As System.Windows.Forms.CheckBox
+	Public WithEvents _lblAlerts_3 As System.Windows.Forms.Label
+	Public WithEvents _Line1_23 As GalraNo.Epm.Components.UI.MITAREXLine
+#End Region 
+End Class

@@ -1,0 +1,60 @@
+Partial Class frmPracticePrefs
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
+#Region "Windows Form Designer generated code "
+	Public WithEvents cboCachePath As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents _lblInfo_25 As System.Windows.Forms.Label
+	Public WithEvents _lblInfo_24 As System.Windows.Forms.Label
+	Public WithEvents _lblInfo_22 As System.Windows.Forms.Label
+	Public WithEvents _fraGeneral_3 As System.Windows.Forms.GroupBox
+	Public WithEvents _vsePracPref_21 As GalraNo.Epm.Components.UI.MITAREXTabPage
+	Public WithEvents _chkExternal_2 As System.Windows.Forms.CheckBox
+	Public WithEvents _fraExternal_2 As System.Windows.Forms.GroupBox
+	Public WithEvents _chkExternal_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkExternal_4 As System.Windows.Forms.CheckBox
+	Public WithEvents _fraExternal_0 As System.Windows.Forms.GroupBox
+	Public WithEvents _vsePracPref_22 As GalraNo.Epm.Components.UI.MITAREXTabPage
+	Public WithEvents lstHolidays As GalraNo.Epm.Components.ListBox.MITAREXListBox
+	Public WithEvents cmdAdmin As GalraNo.Epm.Components.UI.MITAREXFpBtn
+	Public WithEvents _vsePracPref_24 As GalraNo.Epm.Components.UI.MITAREXTabPage
+	Public WithEvents _chkSlidingFee_2 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSlidingFee_1 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSlidingFee_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _vsePracPref_25 As GalraNo.Epm.Components.UI.MITAREXTabPage
+	Public WithEvents _chkCharges_15 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_14 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_13 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_12 As System.Windows.Forms.CheckBox
+	Public WithEvents _optChargeMidLevel_0 As System.Windows.Forms.RadioButton
+	Public WithEvents _optChargeMidLevel_1 As System.Windows.Forms.RadioButton
+	Public WithEvents _chkCharges_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_1 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_2 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_3 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_4 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_6 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_7 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_8 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_9 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_10 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_11 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkCharges_5 As System.Windows.Forms.CheckBox
+	Public WithEvents txtCEFieldCaption As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+	Public WithEvents txtMaxExtChgAmt As GalraNo.Epm.Components.UI.MITAREXMaskedCurrencyBoxEx
+	Public WithEvents _vsePracPref_26 As GalraNo.Epm.Components.UI.MITAREXTabPage
+	Public WithEvents chkBatchGroups As System.Windows.Forms.CheckBox
+	Public WithEvents chkBalAdj As System.Windows.Forms.CheckBox
+	Public WithEvents chkAllowOnTheFlyReasonCode As System.Windows.Forms.CheckBox
+	Public WithEvents _chkPayEntryDefaults_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkPayEntryDefaults_1 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkPayEntryDefaults_2 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkPayEntryDefaults_3 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkPayEntryDefaults_5 As System.Windows.Forms.CheckBox
+	Public WithEvents optFIFO As System.Windows.Forms.RadioButton
+	Public WithEvents optWgtDist As System.Windows.Forms.RadioButton
+	Public WithEvents OptFIFOPRD As System.Windows.Forms.RadioButton
+	Public WithEvents cboTranSpreadSource As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents _lblLabel_34 As System.Windows.Forms.Label
+	Public WithEvents fraDefTransSpread As System.Windows.Forms.GroupBox
+	Public WithEvents _cboWriteOffBal_0 As GalraNo.Epm.Components.UI.MITAREXComboEx
+#End Region
+End Class

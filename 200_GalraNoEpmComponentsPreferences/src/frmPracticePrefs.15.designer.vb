@@ -1,0 +1,50 @@
+Partial Class frmPracticePrefs
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+
+    Public WithEvents txtEDIPassword As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtEDIPracticeID As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtEDIUsername As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _chkState_11 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAutoAdjChargeOvr As System.Windows.Forms.CheckBox
+    Public WithEvents sprASUserDefined As GalraNo.Epm.Components.UI.MITAREXSpread
+    Friend WithEvents lblAsUserDefined As System.Windows.Forms.Label
+    Public WithEvents lstTabs As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Friend WithEvents fraChgSeq As System.Windows.Forms.GroupBox
+    Public WithEvents cmdDrillChgSeq As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents lstChgSeq As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Public WithEvents cmdChgSeqPromoteOne As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents cmdChgSeqDemoteOne As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents cmdChgSeqPromoteTop As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents cmdChgSeqDemoteBottom As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents cboBudgetCycle As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cmdTestLogin As System.Windows.Forms.Button
+    Public WithEvents _fraGeneral_2 As System.Windows.Forms.GroupBox
+    Public WithEvents txtStockId As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _lblInfo_28 As System.Windows.Forms.Label
+    Public WithEvents _cboExport_0 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _cboExport_1 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _lblInfo_11 As System.Windows.Forms.Label
+    Public WithEvents _lblInfo_9 As System.Windows.Forms.Label
+    Public WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Public WithEvents cboDefCasePatType As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents chkDefRefFrmAppt As System.Windows.Forms.CheckBox
+    Public WithEvents _chkExternal_1 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkExternal_3 As System.Windows.Forms.CheckBox
+    Public WithEvents cboTitleBarAttribute1 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents lblTitleBarAttributes As System.Windows.Forms.Label
+    Public WithEvents MitarexLine9 As GalraNo.Epm.Components.UI.MITAREXLine
+    Public WithEvents _line1_31 As GalraNo.Epm.Components.UI.MITAREXLine
+    Public WithEvents _lblInfo_29 As System.Windows.Forms.Label
+    Public WithEvents chkBatchGroupings As System.Windows.Forms.CheckBox
+    Public WithEvents _chkState_12 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents imgPPCheck As System.Windows.Forms.PictureBox
+    Friend WithEvents imgPPAmerExp As System.Windows.Forms.PictureBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents imgPPMstrCard As System.Windows.Forms.PictureBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents imgPPDiscover As System.Windows.Forms.PictureBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+End Class

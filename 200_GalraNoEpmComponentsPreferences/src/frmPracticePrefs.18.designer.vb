@@ -1,0 +1,42 @@
+Partial Class frmPracticePrefs
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
+	Public WithEvents chkSetEncTSBillableDate As CheckBox
+	Public WithEvents cboApplicationLook As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents Label27 As Label
+	Public WithEvents chkEnableMdiTabs As CheckBox
+	Public WithEvents chkConfirmIns As CheckBox
+	Public WithEvents _fraReports_2 As GroupBox
+	Public WithEvents _spnData_19 As GalraNo.Epm.Components.UI.MITAREXSpinner
+	Public WithEvents Label28 As Label
+	Public WithEvents Label29 As Label
+	Public WithEvents chkEHRChargeHoldingTank As CheckBox
+	Public WithEvents chkExtChargeHoldingTank As CheckBox
+	Public WithEvents chkWarnOnMultiEdit As CheckBox
+	Public WithEvents spnEncLimit As GalraNo.Epm.Components.UI.MITAREXSpinner
+	Public WithEvents lblEncLimit As Label
+	Public WithEvents cboSlideType As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents Label30 As Label
+	Public WithEvents chkRequireUDSHomelessStatus As CheckBox
+	Public WithEvents _fraReports_3 As GroupBox
+	Public WithEvents txtLgRptBypassFloor As GalraNo.Epm.Components.UI.MITAREXMaskedLongBoxEx
+	Public WithEvents lblLgRptBypassFloor As Label
+	Public WithEvents chkLgRptBypass As CheckBox
+	Public WithEvents cboNumOfDXOnClaims As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents _lblLabel_95 As Label
+	Friend WithEvents cboOptikPayTran As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Friend WithEvents lblOptikPayTran As Label
+	Public WithEvents chkSuppressSSN As CheckBox
+	Public WithEvents chkEnableApptRemindersFromNextMD As CheckBox
+	Public WithEvents chkNoSlideMinVal As CheckBox
+	Public WithEvents fraFormLabeltemplates As GroupBox
+	Public WithEvents chkReposHideExpiredInsInd As CheckBox
+	Public WithEvents txtWebServiceExportPath As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+	Public WithEvents cmdDrillWebServiceExportPath As GalraNo.Epm.Components.UI.MITAREXFpBtn
+	Public WithEvents lblWebServiceExportPath As GalraNo.Epm.Components.UI.MITAREXLabel
+	Public WithEvents chkDefaultBadDebt As CheckBox
+	Public WithEvents cboDefaultPharmInterface As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents lblDefaultPharmacyInterface As Label
+	Public WithEvents cboUnmatchedRefill As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents lblUnmatchedRefill As Label
+    Public WithEvents chkSkipPaqSignIn As CheckBox
+End Class

@@ -1,0 +1,49 @@
+Partial Class frmPracticePrefs
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+
+    Public WithEvents chkPaqDisableDocumentEdit As System.Windows.Forms.CheckBox
+    Public WithEvents chkUseSettleUpERA As System.Windows.Forms.CheckBox
+    Public WithEvents chkPhoneticSearch As System.Windows.Forms.CheckBox
+    Public WithEvents chkDefaultContractAmount As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCCProcessing As System.Windows.Forms.CheckBox
+    Public WithEvents cboProcessor As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Friend WithEvents lblCCProcessor As System.Windows.Forms.Label
+    Public WithEvents txtETNoSwipeMID As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtETSwipeMID As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Friend WithEvents lblNoSwipeMID As System.Windows.Forms.Label
+    Friend WithEvents lblSwipeMID As System.Windows.Forms.Label
+    Public WithEvents txtETStoreID As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtETTerminalID As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Friend WithEvents lblStoreID As System.Windows.Forms.Label
+    Friend WithEvents lblTerminalID As System.Windows.Forms.Label
+    Public WithEvents chkRptTypeSec As System.Windows.Forms.CheckBox
+    Public WithEvents grpICSPatientPortalOptions As System.Windows.Forms.GroupBox
+    Public WithEvents chkSendAnnotationsWithImage As System.Windows.Forms.CheckBox
+    Public WithEvents chkInProgress As System.Windows.Forms.CheckBox
+    Public WithEvents chkDefEncToInProgress As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAllowDiscounts As System.Windows.Forms.CheckBox
+    Public WithEvents chkTransactionNotes As System.Windows.Forms.CheckBox
+    Friend WithEvents _vsePracPref_33 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Friend WithEvents FileTransfer1 As GalraNo.Epm.Components.Preferences.GalraNoEDI.FileTransfer
+    Friend WithEvents grpTaxRateCharges As System.Windows.Forms.GroupBox
+    Public WithEvents chkRxStatus As System.Windows.Forms.CheckBox
+    Public WithEvents lblStateTxExLib As System.Windows.Forms.Label
+    Public WithEvents cboTxExLib As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Friend WithEvents chkEnbTxEx As System.Windows.Forms.CheckBox
+    Public WithEvents lblTxRateLib As System.Windows.Forms.Label
+    Public WithEvents cboTaxRateLib As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Friend WithEvents chkEnbTaxCharges As System.Windows.Forms.CheckBox
+    Public WithEvents chkRollUpTax As System.Windows.Forms.CheckBox
+    Public WithEvents chkSumTaxByLine As System.Windows.Forms.CheckBox
+    Public WithEvents lblRollUpCaption As System.Windows.Forms.Label
+    Public WithEvents txtRollCaption As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Friend WithEvents FileTransfer2 As GalraNo.Epm.Components.Preferences.GalraNoEDI.FileTransfer
+    Friend WithEvents FileTransfer3 As GalraNo.Epm.Components.Preferences.GalraNoEDI.FileTransfer
+    Friend WithEvents FileTransfer4 As GalraNo.Epm.Components.Preferences.GalraNoEDI.FileTransfer
+    Friend WithEvents FileTransfer5 As GalraNo.Epm.Components.Preferences.GalraNoEDI.FileTransfer
+    Public WithEvents chkSuffPrefixes As System.Windows.Forms.CheckBox
+    Public WithEvents chkCnvtInProgressInd As System.Windows.Forms.CheckBox
+    Public WithEvents chkOmitInProgressEncBudPlans As System.Windows.Forms.CheckBox
+    Public WithEvents chkOmitInProgresEncStmnt As System.Windows.Forms.CheckBox
+    Public WithEvents chkApplyTaxByLine As System.Windows.Forms.CheckBox
+End Class

@@ -1,0 +1,55 @@
+Partial Class frmPracticePrefs
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtEMPIUrl As System.Windows.Forms.TextBox
+    Public WithEvents chkOMIgnorePediatricRecommendationInd As GalraNo.Epm.Components.UI.MITAREXCheckBox
+    Friend WithEvents grpOMFluSeason As System.Windows.Forms.GroupBox
+    Friend WithEvents lblOMEndFluSeason As System.Windows.Forms.Label
+    Public WithEvents cboOMFluSeasonEnd As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Friend WithEvents lblOMStartFluSeason As System.Windows.Forms.Label
+    Public WithEvents cboOMFluSeasonStart As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Friend WithEvents _lblState_9 As Label
+    Friend WithEvents _lblState_4 As Label
+    Public WithEvents cboAccountRcptBottom As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Friend WithEvents grpOMAutoRelease As System.Windows.Forms.GroupBox
+    Friend WithEvents lblOMDefaultTaskGrp As System.Windows.Forms.Label
+    Public WithEvents cboOMDefaultTaskGrp As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Friend WithEvents lblAutoReleaseOption As System.Windows.Forms.Label
+    Public WithEvents cboOMAutoReleaseOption As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Friend WithEvents lblImizedBillsAcntRcptBottom As System.Windows.Forms.Label
+    Friend WithEvents ctlHelpItemizedBills As GalraNo.Epm.Components.UI.NGEPMHelp
+    Public WithEvents chkBadDebtEncounter As CheckBox
+    Public WithEvents _chkCharges_16 As CheckBox
+    Public WithEvents chkSingleBaseUnitEncInd As CheckBox
+    Public WithEvents chkReqNumOfPmt As CheckBox
+    Friend WithEvents chkCOBBilledAmt As CheckBox
+    Friend WithEvents chkCOBAllowedAmt As CheckBox
+    Friend WithEvents lblNotification As Label
+    Public WithEvents _vsePracPref_38 As UI.MITAREXTabPage
+    Friend WithEvents grpBoxNotification As GroupBox
+    Public WithEvents chkEnablePatient As CheckBox
+    Friend WithEvents ctlHelpNotification As UI.NGEPMHelp
+    Public WithEvents chkDefaultNotification As CheckBox
+    Public WithEvents _imgEmail As PictureBox
+    Friend WithEvents lvPatientNotification As Controls.Grids.NGListView
+    Public WithEvents _cboInput_0 As UI.MITAREXComboEx
+    Public WithEvents _cmbo_0 As UI.MITAREXComboEx
+    Public WithEvents _cmbo_1 As UI.MITAREXComboEx
+    Public WithEvents _cmbo_3 As UI.MITAREXComboEx
+    Public WithEvents _cmbo_2 As UI.MITAREXComboEx
+    Public WithEvents _cmbo_4 As UI.MITAREXComboEx
+    Public WithEvents _cboInput_1 As UI.MITAREXComboEx
+    Public WithEvents _cboInput_2 As UI.MITAREXComboEx
+    Public WithEvents _cboInput_4 As UI.MITAREXComboEx
+    Public WithEvents _cboInput_3 As UI.MITAREXComboEx
+    Public WithEvents _imgPhone As PictureBox
+    Public WithEvents _imgPortal As PictureBox
+    Public WithEvents _imgTalk As PictureBox
+    Public WithEvents _imgVoice As PictureBox
+    Friend WithEvents lblAutoRelaseTimeFrameAfterDays As Label
+    Friend WithEvents txtAutoRelaseTimeFrameExpireAfterDays As TextBox
+    Public WithEvents lblAutoRelaseTimeframeExpiresAfter As Label
+    Friend WithEvents lblFutRecOrderExpAfterMonths As Label
+    Friend WithEvents txtFutureRecurringOrderExpireAfterMonths As TextBox
+End Class

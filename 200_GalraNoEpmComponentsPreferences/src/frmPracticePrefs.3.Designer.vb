@@ -1,0 +1,56 @@
+Partial Class frmPracticePrefs
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+
+    Public WithEvents _chkFeeTicket_2 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkFeeTicket_0 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkFeeTicket_1 As System.Windows.Forms.CheckBox
+    Public WithEvents txtETMerchantID As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtFeeTicketUser3Name As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _cboFeeTicketUser_2 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _cboFeeTicketUser_1 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _cboFeeTicketUser_0 As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _lblLabel_65 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_64 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_24 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_23 As System.Windows.Forms.Label
+    Public WithEvents _fraFeeTicket_2 As System.Windows.Forms.GroupBox
+    Public WithEvents txtAssignment As System.Windows.Forms.TextBox
+    Public WithEvents _optFeeTicket_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _optFeeTicket_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _optFeeTicket_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _fraFeeTicket_0 As System.Windows.Forms.GroupBox
+    Public WithEvents _optFeeTicket_5 As System.Windows.Forms.RadioButton
+    Public WithEvents _optFeeTicket_4 As System.Windows.Forms.RadioButton
+    Public WithEvents _optFeeTicket_3 As System.Windows.Forms.RadioButton
+    Public WithEvents _fraFeeTicket_1 As System.Windows.Forms.GroupBox
+    Public WithEvents _lblInfo_14 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_17 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_22 As System.Windows.Forms.Label
+    Public WithEvents _Line1_30 As GalraNo.Epm.Components.UI.MITAREXLine
+    Public WithEvents _Line1_28 As GalraNo.Epm.Components.UI.MITAREXLine
+    Public WithEvents _vsePracPref_13 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents chkDupePayer As System.Windows.Forms.CheckBox
+    Public WithEvents chkDispLst4SSNChrs As System.Windows.Forms.CheckBox
+    Public WithEvents chkExcludeSSNAll As System.Windows.Forms.CheckBox
+    Public WithEvents chkCaseManAllowPayerEdit As System.Windows.Forms.CheckBox
+    Public WithEvents chkEnableCaseMan As System.Windows.Forms.CheckBox
+    Public WithEvents chkDispContactPref As System.Windows.Forms.CheckBox
+    Public WithEvents chkDefaultExpiredPatients As System.Windows.Forms.CheckBox
+    Public WithEvents _txtAdvisor_0 As System.Windows.Forms.TextBox
+    Public WithEvents _txtAdvisor_1 As System.Windows.Forms.TextBox
+    Public WithEvents chkOutsource As System.Windows.Forms.CheckBox
+    Public WithEvents chkPWDMinSession As System.Windows.Forms.CheckBox
+    Public WithEvents _spnData_0 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents chkCitySearchInd As System.Windows.Forms.CheckBox
+    Public WithEvents chkEligRef As System.Windows.Forms.CheckBox
+    Public WithEvents chkSSNAllowAlphaNum As System.Windows.Forms.CheckBox
+    Public WithEvents chkAutoClosing As System.Windows.Forms.CheckBox
+    Public WithEvents chkPrivatePatList As System.Windows.Forms.CheckBox
+    Public WithEvents chkLBSDup As System.Windows.Forms.CheckBox
+    Public WithEvents chkSSNDup As System.Windows.Forms.CheckBox
+    Public WithEvents txtDefAreaCode As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtPayerU1 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtExcludeSSN As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents cboMedNecState As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _spnData_14 As GalraNo.Epm.Components.UI.MITAREXSpinner
+End Class

@@ -1,0 +1,66 @@
+Partial Friend Class frmPracticePrefs
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+#Region "Windows Form Designer generated code "
+    Public WithEvents cboSearchBy As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboAgingDates As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboReportFirstQtr As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _lblLabel_83 As System.Windows.Forms.Label
+    Public WithEvents _lblInfo_26 As System.Windows.Forms.Label
+    Public WithEvents _lblInfo_23 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_29 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_15 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_63 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_62 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_61 As System.Windows.Forms.Label
+    Public WithEvents _lblInfo_19 As System.Windows.Forms.Label
+    Public WithEvents _lblInfo_18 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_7 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_35 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_58 As System.Windows.Forms.Label
+    Public WithEvents _fraGeneral_0 As System.Windows.Forms.GroupBox
+    Public WithEvents sprRelationReq As GalraNo.Epm.Components.UI.MITAREXSpread
+    Public WithEvents _vsePracPref_0 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents chkVisitPayerCopayInd As System.Windows.Forms.CheckBox
+    Public WithEvents chkRqPatStatus As System.Windows.Forms.CheckBox
+    Public WithEvents chkDisplayPatStatus As System.Windows.Forms.CheckBox
+    Public WithEvents chkPractPayerSpecInfo As System.Windows.Forms.CheckBox
+    Public WithEvents txtDefEventSIMS As GalraNo.Epm.Components.UI.MITAREXDateCombo
+    Public WithEvents chkDefEventSIMs As System.Windows.Forms.CheckBox
+    Public WithEvents _lblLabel_36 As System.Windows.Forms.Label
+    Public WithEvents fraEventSims As System.Windows.Forms.GroupBox
+    Public WithEvents chkMrktPlanReqd As System.Windows.Forms.CheckBox
+    Public WithEvents _chk3dMRNbr_2 As System.Windows.Forms.CheckBox
+    Public WithEvents _chk3dMRNbr_1 As System.Windows.Forms.CheckBox
+    Public WithEvents _chk3dMRNbr_0 As System.Windows.Forms.CheckBox
+    Public WithEvents fraMedRecNbr As System.Windows.Forms.GroupBox
+    Public WithEvents chkDefGuar As System.Windows.Forms.CheckBox
+    Public WithEvents chkAutoAsgnResp As System.Windows.Forms.CheckBox
+    Public WithEvents chkAssignBenefits As System.Windows.Forms.CheckBox
+    Public WithEvents _chkUDReqd_5 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkUDReqd_6 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkUDReqd_7 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkUDReqd_8 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkUDReqd_4 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkUDReqd_3 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkUDReqd_2 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkUDReqd_1 As System.Windows.Forms.CheckBox
+    Public WithEvents _txtChartsUD_4 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtChartsUD_3 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtChartsUD_2 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtChartsUD_1 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtChartsUD_8 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtChartsUD_7 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtChartsUD_6 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _txtChartsUD_5 As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents _lblLabel_75 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_74 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_73 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_31 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_2 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_3 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_0 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_1 As System.Windows.Forms.Label
+    Public WithEvents fraChart As System.Windows.Forms.GroupBox
+    Public WithEvents sprChartRequire As GalraNo.Epm.Components.UI.MITAREXSpread
+#End Region
+End Class

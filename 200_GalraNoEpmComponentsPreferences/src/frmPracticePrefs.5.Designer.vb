@@ -1,0 +1,63 @@
+Partial Friend Class frmPracticePrefs
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
+#Region "Upgrade Support "
+	Public WithEvents cboReleaseInfo As GalraNo.Epm.Components.UI.MITAREXComboEx
+	Public WithEvents _lblLabel_8 As System.Windows.Forms.Label
+	Public WithEvents _vsePracPref_1 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents _chkSchedViewOptions_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _fraApptSched_5 As System.Windows.Forms.GroupBox
+	Public WithEvents _chkSchedAppts_12 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_11 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_10 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_9 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_1 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_3 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_4 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_8 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_2 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_6 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_7 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkSchedAppts_5 As System.Windows.Forms.CheckBox
+    Public WithEvents _fraApptSched_4 As System.Windows.Forms.GroupBox
+    Public WithEvents chkAllowIntervalOverride As System.Windows.Forms.CheckBox
+    Public WithEvents _spnData_1 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents cboDefApptReminder As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboInterval As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboDefStartTime As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboDefEndTime As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents _lblLabel_40 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_41 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_42 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_87 As System.Windows.Forms.Label
+    Public WithEvents _lblLabel_39 As System.Windows.Forms.Label
+    Public WithEvents _fraApptSched_3 As System.Windows.Forms.GroupBox
+    Public WithEvents _chkASSrchAhead_3 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkASSrchAhead_2 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkASSrchAhead_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _chkASSrchAhead_1 As System.Windows.Forms.CheckBox
+	Public WithEvents _fraApptSched_2 As System.Windows.Forms.GroupBox
+    Public WithEvents sprASRequire As GalraNo.Epm.Components.UI.MITAREXSpread
+    Public WithEvents _vsePracPref_2 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents _chkState_10 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkState_9 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkState_4 As System.Windows.Forms.CheckBox
+    Public WithEvents txtStmtCountDollar As GalraNo.Epm.Components.UI.MITAREXMaskedCurrencyBoxEx
+    Public WithEvents txtStmtCountPercent As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents fraStatementCounter As System.Windows.Forms.GroupBox
+    Public WithEvents _chkState_2 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkState_1 As System.Windows.Forms.CheckBox
+    Public WithEvents chkPrefixPrac As System.Windows.Forms.CheckBox
+    Public WithEvents chkStmtRemitPhone As System.Windows.Forms.CheckBox
+    Public WithEvents _spnData_12 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnData_13 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _lblInfo_20 As System.Windows.Forms.Label
+    Public WithEvents _lblInfo_21 As System.Windows.Forms.Label
+    Public WithEvents fraStmtDays As System.Windows.Forms.GroupBox
+    Public WithEvents chkVoidCharge As System.Windows.Forms.CheckBox
+    Public WithEvents chkExcludeZeroEncounter As System.Windows.Forms.CheckBox
+    Public WithEvents chkShowPhoneNumber As System.Windows.Forms.CheckBox
+    Public WithEvents chkShowLastStatement As System.Windows.Forms.CheckBox
+    Public WithEvents chkShowVisitNumber As System.Windows.Forms.CheckBox
+#End Region
+End Class

@@ -1,0 +1,45 @@
+Partial Class frmUserPrefs
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+    Public WithEvents MitarexLine1 As GalraNo.Epm.Components.UI.MITAREXLine
+    Public WithEvents chkPadMRNBarcode As System.Windows.Forms.CheckBox
+    Public WithEvents chkSinglePatientBC As System.Windows.Forms.CheckBox
+    Public WithEvents cboToolbar As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents chkCacheDocTypes As System.Windows.Forms.CheckBox
+    Public WithEvents chkDisableAutoSecure As System.Windows.Forms.CheckBox
+    Public WithEvents MitarexLine2 As GalraNo.Epm.Components.UI.MITAREXLine
+    Public WithEvents MitarexLine3 As GalraNo.Epm.Components.UI.MITAREXLine
+    Public WithEvents Label10 As System.Windows.Forms.Label
+    Public WithEvents chkSmallToolbar As System.Windows.Forms.CheckBox
+    Public WithEvents chkDisableAnnotationSave As System.Windows.Forms.CheckBox
+    Public WithEvents cboCursorStart As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents lblCursorStart As System.Windows.Forms.Label
+    Public WithEvents lbbDefaultRendering As System.Windows.Forms.Label
+    Public WithEvents cboDefaultRendering As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents fraPrintClaims As System.Windows.Forms.GroupBox
+    Public WithEvents chkDisplayICSImages As System.Windows.Forms.CheckBox
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents chkRefresh As System.Windows.Forms.CheckBox
+    Public WithEvents MitarexLine4 As GalraNo.Epm.Components.UI.MITAREXLine
+    Public WithEvents cmdSignatureFont As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents txtSingatureFont As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents cmdSignatureColor As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents txtSignatureColor As GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
+    Public WithEvents lblSignatureColor As System.Windows.Forms.Label
+    Public WithEvents lblSigColor As System.Windows.Forms.Label
+    Public WithEvents spnSignatureSize As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents lbSignatureFontSize As System.Windows.Forms.Label
+    Public WithEvents chkPhoneticSearch As System.Windows.Forms.CheckBox
+    Public WithEvents chkNewSearchOption As System.Windows.Forms.CheckBox
+    Public WithEvents txtUserETMerchantID As UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtUserETStoreID As UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtUserETTerminalID As UI.MITAREXMaskedTextBoxEx
+    Friend WithEvents lblUserStoreID As Windows.Forms.Label
+    Friend WithEvents lblUserTerminalID As Windows.Forms.Label
+    Friend WithEvents lblUserNoSwipeMID As Windows.Forms.Label
+    Friend WithEvents lblUserSwipeMID As Windows.Forms.Label
+    Public WithEvents txtUserETNoSwipeMID As UI.MITAREXMaskedTextBoxEx
+    Public WithEvents txtUserETSwipeMID As UI.MITAREXMaskedTextBoxEx
+    Friend WithEvents ctlHelpPaymentProcess As UI.NGEPMHelp
+    Public WithEvents lblUserRegKeyID As UI.MITAREXLabel
+End Class

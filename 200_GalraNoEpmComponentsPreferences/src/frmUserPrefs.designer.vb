@@ -1,0 +1,61 @@
+Partial Friend Class frmUserPrefs
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
+#Region "Windows Form Designer generated code "
+    Public WithEvents chkFeeTicketOptions As System.Windows.Forms.CheckBox
+    Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+    Public WithEvents lstPrinting As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Public WithEvents chkDefault As System.Windows.Forms.CheckBox
+    Public WithEvents fraGeneral As System.Windows.Forms.GroupBox
+    Public WithEvents _vseUserPrefs_2 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents _spnLimit_0 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_1 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_2 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_3 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_4 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_5 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_6 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_7 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_8 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_9 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _spnLimit_10 As GalraNo.Epm.Components.UI.MITAREXSpinner
+    Public WithEvents _lblLogon_3 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_2 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_14 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_12 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_11 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_10 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_9 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_8 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_7 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_6 As System.Windows.Forms.Label
+    Public WithEvents _lblLogon_5 As System.Windows.Forms.Label
+    Public WithEvents _vseUserPrefs_3 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents lstTableLeft As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Public WithEvents lstTableRight As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Public WithEvents _chkAdvisor_1 As System.Windows.Forms.CheckBox
+    Public WithEvents _chkAdvisor_0 As System.Windows.Forms.CheckBox
+    Public WithEvents cmdLeftAdvPromote As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents cmdLeftAdvDemote As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents cmdRightAdvPromote As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents cmdRightAdvDemote As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _vseUserPrefs_4 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents chkTasksRefresh As System.Windows.Forms.CheckBox
+    Public WithEvents _optTasksSortOrder_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _optTasksSortOrder_0 As System.Windows.Forms.RadioButton
+    Public WithEvents cboTasksSortCol As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents cboTasksColor As GalraNo.Epm.Components.UI.MITAREXComboEx
+    Public WithEvents sprWLMgrColumnDisplay As GalraNo.Epm.Components.UI.MITAREXSpread
+    Public WithEvents lblWorklogColumns As System.Windows.Forms.Label
+    Public WithEvents lblTasksSort As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents _vseUserPrefs_5 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents lstLocations As GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Public WithEvents _cmdPromote_0 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdDemote_0 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdPromote_1 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents _cmdDemote_1 As GalraNo.Epm.Components.UI.MITAREXFpBtn
+    Public WithEvents lblDayFields As System.Windows.Forms.Label
+    Public WithEvents _vseUserPrefs_6 As GalraNo.Epm.Components.UI.MITAREXTabPage
+    Public WithEvents chkExpandResults As System.Windows.Forms.CheckBox
+#End Region
+End Class

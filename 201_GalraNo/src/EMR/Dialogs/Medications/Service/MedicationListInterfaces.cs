@@ -1,0 +1,47 @@
+namespace GalraNo.EMR.Dialogs.Medications.Service
+{
+    /// <summary>
+    /// SaveMedList, GetMedList and GetMedListWhoWhen switch on these members, so a new member does
+    /// nothing there until a case is added.
+    /// </summary>
+    public enum MedListTypeEnum
+    {
+        Problem,
+        Payer,
+        PracticeInterface
+    }
+
+    public interface IMedicationList
+    {
+        IMedicationListOwner Owner { get; }
+
+        void SaveList();
+        void LoadList();
+
+    }
+
+    /// <summary>
+    /// The entity a medication list belongs to: a payer, a practice or a diagnosis code.
+    /// </summary>
+    public interface IMedicationListOwner
+    {
+        string Id
+        {
+            get;
+            set;
+        }
+
+        string Name
+        {
+            get;
+            set;
+        }
+
+        string Description
+        {
+            get;
+            set;
+        }
+
+    }
+}

@@ -1,0 +1,9 @@
+namespace GalraNo.Hie.Model.PatientServices.Server
+{
+    /// <summary>
+    /// Carries only the shared acknowledgement fields.
+    /// </summary>
+    public class CreateOrUpdateResponseBo : BaseResponseBo
+    {
+    } 
+}

@@ -1,0 +1,35 @@
+using GalraNo.Hie.Core.BusinessObjects;
+
+namespace GalraNo.Hie.Model.PatientServices.Server
+{
+    /// <summary>
+    /// Commit codes sit before Application codes in declaration order. Do not renumber or reorder
+    /// if any value is stored as an integer.
+    /// </summary>
+    public enum AckType
+    {
+        CommitAccept,
+        CommitReject,
+        CommitError,
+        ApplicationError,
+        ApplicationAccept,
+        ApplicationReject
+    }
+
+    /// <summary>
+    /// Error has value zero, so a default AckDetailType reads as Error.
+    /// </summary>
+    public enum AckDetailType
+    {
+        Error,
+        Warning,
+        Informational
+    }
+
+    public interface IMessageHeader
+    {
+        string MessageId { get; set; }
+        AssigningAuthorityBo SendingSystemId { get; set; }
+        AssigningAuthorityBo ReceivingSystemId { get; set; }
+    }
+}

@@ -1,0 +1,12 @@
+using Dwf;
+
+namespace CadInterop
+{
+    internal class MetafileOptions : FormatOptions
+    {
+        public MetafileOptions()
+        {
+        }
+    }
+
+}

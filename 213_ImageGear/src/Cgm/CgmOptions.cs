@@ -1,0 +1,12 @@
+using Dwf;
+
+namespace Cgm
+{
+    internal class CgmOptions : FormatOptions
+    {
+        public CgmOptions()
+        {
+        }
+    }
+
+}

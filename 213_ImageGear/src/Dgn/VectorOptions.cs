@@ -1,0 +1,12 @@
+using Dwf;
+
+namespace Dgn
+{
+    internal class VectorOptions : FormatOptions
+    {
+        public VectorOptions()
+        {
+        }
+    }
+
+}

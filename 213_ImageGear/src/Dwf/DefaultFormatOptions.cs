@@ -1,0 +1,9 @@
+namespace Dwf
+{
+	internal class DefaultFormatOptions : IGFormatOptions
+	{
+		public DefaultFormatOptions()
+		{
+		}
+	}
+}

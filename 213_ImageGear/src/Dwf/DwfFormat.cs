@@ -1,0 +1,384 @@
+using App.VectorInterop;
+using ImageGear.Core;
+using ImageGear.Formats;
+using ImageGear.Vector;
+using System;
+using System.IO;
+using System.Security.Permissions;
+using System.Threading;
+using U3D;
+
+namespace Dwf
+{
+    internal class DwfFormat : ImageFormatBase
+    {
+        static DwfFormat()
+        {
+            ih = new object();
+        }
+
+        internal DwfFormat()
+        {
+            p();
+            r();
+        }
+
+        [PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
+        public override int GetPageCount(SeekableStream ios, FormatOptions FrmtOptions)
+        {
+            int pageCount = new int();
+            object syncRoot;
+            Monitor.Enter(syncRoot = ih);
+            try
+            {
+                pageCount = GetPageCountInternal(ios, FrmtOptions);
+            }
+            finally
+            {
+                Monitor.Exit(syncRoot);
+            };
+            return pageCount;
+        }
+
+        [PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
+        public override bool CanBeDetected(SeekableStream ios)
+        {
+            bool detected = new bool();
+            object syncRoot;
+            Monitor.Enter(syncRoot = ih);
+            try
+            {
+                detected = Detect(ios);
+            }
+            finally
+            {
+                Monitor.Exit(syncRoot);
+            };
+            return detected;
+        }
+
+        [PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
+        public override ImGearPage ReadPage(SeekableStream ios, int PageNum, IGFormatCommands Options, FormatOptions FrmtOptions)
+        {
+            ImGearPage page = null;
+            object syncRoot;
+            Monitor.Enter(syncRoot = ih);
+            try
+            {
+                page = ReadPageInternal(ios, PageNum, Options, FrmtOptions, null);
+            }
+            finally
+            {
+                Monitor.Exit(syncRoot);
+            };
+            return page;
+        }
+
+        public override ImGearRasterPage ReadThumbnail(SeekableStream ios, int PageNum, IGFormatCommands options, FormatOptions FrmtOptions)
+        {
+            return null;
+        }
+
+        [PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
+        public override ImGearDocument ReadDocument(SeekableStream IOStream, int StartPageNumber, int PageCount, IGFormatCommands Options, FormatOptions FrmtOptions)
+        {
+            ImGearDocument document = null;
+            object syncRoot;
+            Monitor.Enter(syncRoot = ih);
+            try
+            {
+                document = ReadDocumentInternal(IOStream, StartPageNumber, PageCount, Options, FrmtOptions);
+            }
+            finally
+            {
+                Monitor.Exit(syncRoot);
+            };
+            return document;
+        }
+
+        public override bool CanWrite(ImGearPage Page, ImGearCompressions Compression, ImGearSaveOptions SaveOptions)
+        {
+            return true;
+        }
+
+        [PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
+        public override void WriteStdPage(ImGearPage Page, SeekableStream ios, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
+        {
+            object syncRoot;
+            Monitor.Enter(syncRoot = ih);
+            try
+            {
+                WritePageInternal(Page, ios, PageNum, Compression, SaveMode, SaveOptions, FrmtOptions);
+            }
+            finally
+            {
+                Monitor.Exit(syncRoot);
+            };
+            return;
+        }
+
+        public override void WriteDocument(ImGearDocument Doc, SeekableStream ios, int StartPageFile, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorGeneral);
+            return;
+        }
+
+        private void ThrowLastError()
+        {
+            int errorCount = DwfNativeMethods.DWFGetErrorCount();
+            if (errorCount > 0)
+            {
+                int errorCode = new int();
+                byte[] message = new byte[1024];
+                DwfNativeMethods.DWFGetError(errorCount - 1, ref errorCode, message, message.Length - 1);
+                ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, NativeHelper.BytesToString(message));
+            };
+        }
+
+        private ImGearDocument ReadDocumentInternal(SeekableStream stream, int startPage, int endPage, IGFormatCommands options, FormatOptions formatOptions)
+        {
+            ImGearDocument document = new ImGearDocument();
+            if (endPage < 0)
+            {
+                endPage = base.GetPageCount(stream);
+            };
+            int pageIndex = new int();
+            byte[] fileData = new byte[(int)stream.Length];
+            stream.Read(fileData, 0, fileData.Length);
+            for (pageIndex = startPage; pageIndex < endPage; pageIndex++)
+            {
+                ImGearPage page = ReadPageInternal(stream, pageIndex, options, formatOptions, fileData);
+                if (page == null)
+                    continue;
+                document.Pages.Add(page);
+            };
+            return document;
+        }
+
+        private ImGearPage ReadPageInternal(SeekableStream stream, int pageNumber, IGFormatCommands options, FormatOptions formatOptions, byte[] fileData)
+        {
+            ImGearPage page = null;
+            IntPtr reader = IntPtr.Zero;
+            IntPtr vectorHandle = IntPtr.Zero;
+            try
+            {
+                try
+                {
+                    DwfNativeMethods.DWFClearErrors();
+                    DefaultFormatOptions dwfOptions = (DefaultFormatOptions)formatOptions;
+                    if (fileData == null)
+                    {
+                        fileData = new byte[(int)stream.Length];
+                        stream.Read(fileData, 0, fileData.Length);
+                    };
+                    reader = DwfNativeMethods.DWFCreateReader(fileData, fileData.Length, (int)dwfOptions.a);
+                    int pageType = 0;
+                    int rasterSize = 0;
+                    DwfNativeMethods.DWFGetPageType(reader, pageNumber, ref pageType, ref rasterSize);
+                    if (pageType == 0)
+                    {
+                        byte[] rasterData = new byte[rasterSize];
+                        DwfNativeMethods.DWFReadRasterPage(reader, pageNumber, rasterData, rasterSize);
+                        MemoryStream rasterStream = new MemoryStream(rasterData);
+                        page = ImGearFileFormats.LoadPage(rasterStream, 0);
+                        ThrowLastError();
+                    }
+                    else
+                    {
+                        int[] bitDepths = new int[3];
+                        bitDepths[0] = bitDepths[1] = bitDepths[2] = 8;
+                        int width = 0;
+                        int height = 0;
+                        DwfNativeMethods.DWFReadVectorPage(reader, pageNumber, ref vectorHandle, ref width, ref height);
+                        ThrowLastError();
+                        page = new ImGearVectPage(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.ImGearColorSpaceTrueMono), bitDepths);
+                        ((ImGearVectPage)page).vectorData.hx = vectorHandle;
+                    };
+                }
+                catch (Exception ex)
+                {
+                    if (vectorHandle != IntPtr.Zero)
+                    {
+                        NativeVectorMethods.DataDestroy(vectorHandle);
+                    };
+                    if (ex is ImGearException)
+                    {
+                        throw ex;
+                    }
+                    ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, "Can't read page");
+                };
+            }
+            finally
+            {
+                if (reader != IntPtr.Zero)
+                {
+                    DwfNativeMethods.DWFDestroyReader(reader);
+                };
+            };
+            return page;
+        }
+
+        private void WritePageInternal(ImGearPage page, SeekableStream stream, int pageNumber, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, FormatOptions formatOptions)
+        {
+            IntPtr vectorHandle = IntPtr.Zero;
+            byte[] rasterData = null;
+            int rasterSize = 0;
+            IntPtr writer = IntPtr.Zero;
+            try
+            {
+                try
+                {
+                    DwfNativeMethods.DWFClearErrors();
+                    if (page as ImGearVectPage != null)
+                    {
+                        ImGearVectPage vectorPage = (ImGearVectPage)page;
+                        vectorHandle = vectorPage.VectorData.hx;
+                        if (vectorHandle == IntPtr.Zero)
+                        {
+                            ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorParameter, "Vector data i s empty");
+                        };
+                    }
+                    else
+                    {
+                        if (page as ImGearRasterPage != null)
+                        {
+                            MemoryStream rasterStream = new MemoryStream();
+                            ImGearFileFormats.SavePage(page, rasterStream, 0, ImGearSavingModes.ImGearSaveDefault, ImGearSavingFormats.ImGearSavingDWF);
+                            rasterData = rasterStream.ToArray();
+                            if (rasterData == null || rasterData.Length == 0)
+                            {
+                                ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorParameter, "Raster image can't be saved as DWF file");
+                            };
+                            rasterSize = rasterData.Length;
+                        };
+                    };
+                    DefaultFormatOptions dwfOptions = (DefaultFormatOptions)formatOptions;
+                    int rasterFormat = 0;
+                    int contentSize = 0;
+                    byte[] buffer = null;
+                    int offset = 0;
+                    int chunkSize = 0;
+                    switch (dwfOptions.ig)
+                    {
+                        case ImGearFormats.ImGearFormatBMP:
+                            rasterFormat = 2;
+                            break;
+                        case ImGearFormats.ImGearFormatGIF:
+                            rasterFormat = 4;
+                            break;
+                        case ImGearFormats.imGearFormatJFIF:
+                            rasterFormat = 14;
+                            break;
+                        case ImGearFormats.ImGearFormatTIFF_FB:
+                            rasterFormat = 31;
+                            break;
+                        case ImGearFormats.ImGearFormatTIFF_JPEG:
+                            rasterFormat = 33;
+                            break;
+                        case ImGearFormats.ImGearFormatPNG:
+                            rasterFormat = 39;
+                            break;
+                        case ImGearFormats.ImGearFormatWBMP:
+                            rasterFormat = 21;
+                            break;
+                        case ImGearFormats.imGearFormatJPEG2000:
+                            rasterFormat = 40;
+                            break;
+                        default:
+                            rasterFormat = 33;
+                            break;
+                    };
+                    writer = DwfNativeMethods.DWFCreateWriter(vectorHandle, (int)page.DIB.Width, (int)page.DIB.Height, rasterFormat, rasterData, rasterSize);
+                    contentSize = DwfNativeMethods.DWFWriteContent(writer);
+                    buffer = new byte[4096];
+                    offset = 0;
+                    while (true)
+                    {
+                        chunkSize = contentSize >= offset + buffer.Length ? buffer.Length : contentSize - offset;
+                        if (chunkSize <= 0)
+                        {
+                            break;
+                        };
+                        DwfNativeMethods.DWFFlushInternalBuffer(writer, buffer, offset, chunkSize);
+                        offset += chunkSize;
+                        stream.Write(buffer, 0, chunkSize);
+                    };
+                    ThrowLastError();
+                }
+                catch (Exception ex)
+                {
+                    if (ex is ImGearException)
+                    {
+                        throw ex;
+                    }
+                    ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, "Can't read page");
+                };
+            }
+            finally
+            {
+                if (writer != IntPtr.Zero)
+                {
+                    DwfNativeMethods.DWFDestroyWriter(writer);
+                };
+            };
+            return;
+        }
+
+        private bool Detect(SeekableStream stream)
+        {
+            try
+            {
+                if (stream.Length > 12)
+                {
+                    byte[] header = new byte[12];
+                    stream.Read(header, 0, header.Length);
+                    return !(DwfNativeMethods.DWFDetect(header, header.Length) == 0);
+                };
+            }
+            catch (EndOfStreamException ex)
+            {
+                throw ex;
+            }
+            catch (Exception)
+            {
+            }
+            return false;
+        }
+
+        private int GetPageCountInternal(SeekableStream stream, FormatOptions formatOptions)
+        {
+            int pageCount = 0;
+            IntPtr reader = IntPtr.Zero;
+            try
+            {
+                try
+                {
+                    DwfNativeMethods.DWFClearErrors();
+                    DefaultFormatOptions dwfOptions = (DefaultFormatOptions)formatOptions;
+                    byte[] fileData = new byte[(int)stream.Length];
+                    stream.Read(fileData, 0, fileData.Length);
+                    reader = DwfNativeMethods.DWFCreateReader(fileData, fileData.Length, (int)dwfOptions.a);
+                    pageCount = DwfNativeMethods.DWFGetPageCount(reader);
+                    ThrowLastError();
+                }
+                catch (Exception ex)
+                {
+                    if (ex is ImGearException)
+                    {
+                        throw ex;
+                    }
+                    ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, "Can't get page count");
+                };
+            }
+            finally
+            {
+                if (reader != IntPtr.Zero)
+                {
+                    DwfNativeMethods.DWFDestroyReader(reader);
+                };
+            };
+            return pageCount;
+        }
+
+    }
+}

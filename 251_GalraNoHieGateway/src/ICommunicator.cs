@@ -1,0 +1,15 @@
+using System;
+using GalraNo.Hie.Configuration.ConfigSections;
+using GalraNo.Core.Logging;
+
+namespace GalraNo.Hie.Gateway
+{
+    /// <summary>
+    /// Runs an outgoing call under the given security settings, passing the request to the execute
+    /// delegate and returning its result.
+    /// </summary>
+    public interface ICommunicator
+    {
+        object Communicate(SecurityElement security, Func<object, object> execute, ICoreLogger logger, object request);
+    }
+}

@@ -1,0 +1,36 @@
+namespace GalraNo.Hie.Gateway.Properties {
+    
+    
+    [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
+    [global::System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "12.0.0.0")]
+    internal sealed partial class Settings : global::System.Configuration.ApplicationSettingsBase {
+        
+        private static Settings defaultInstance = ((Settings)(global::System.Configuration.ApplicationSettingsBase.Synchronized(new Settings())));
+        
+        public static Settings Default {
+            get {
+                return defaultInstance;
+            }
+        }
+        
+        [global::System.Configuration.ApplicationScopedSettingAttribute()]
+        [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
+        [global::System.Configuration.SpecialSettingAttribute(global::System.Configuration.SpecialSetting.WebServiceUrl)]
+        [global::System.Configuration.DefaultSettingValueAttribute("http://example.org/PDQSupplier_Soap12")]
+        public string GalraNo_Interfaces_HIEGateway_WebReference_PDQSupplier_Service {
+            get {
+                return ((string)(this["GalraNo_Interfaces_HIEGateway_WebReference_PDQSupplier_Service"]));
+            }
+        }
+        
+        [global::System.Configuration.ApplicationScopedSettingAttribute()]
+        [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
+        [global::System.Configuration.SpecialSettingAttribute(global::System.Configuration.SpecialSetting.WebServiceUrl)]
+        [global::System.Configuration.DefaultSettingValueAttribute("http://servicelocation/PIXManager_Soap12")]
+        public string GalraNo_Interfaces_HIEGateway_WebReference1_PIXManager_Service {
+            get {
+                return ((string)(this["GalraNo_Interfaces_HIEGateway_WebReference1_PIXManager_Service"]));
+            }
+        }
+    }
+}

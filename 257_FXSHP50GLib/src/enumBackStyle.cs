@@ -1,0 +1,15 @@
+namespace FXSHP50GLib
+{
+    /// <summary>
+    /// Implicit values 0 to 5 must match the COM library, so new members go only at the end.
+    /// </summary>
+    public enum enumBackStyle
+    {
+        BACK_Transparent,
+        BACK_Opaque,
+        BACK_Translucent,
+        BACK_Gradient,
+        BACK_TranslucentGradient,
+        BACK_TileImage
+    }
+}

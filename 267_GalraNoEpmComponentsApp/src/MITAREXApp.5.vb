@@ -1,0 +1,545 @@
+Partial Public Class MITAREXApp
+
+#Region " Cache Structure Types "
+	' CacheStructure
+	Structure CacheType
+		Dim sTable As String
+		Dim sColumns As String
+		Dim sWhere As String
+		Dim sOrderBy As String
+		Dim sLastTimestamp As String
+		Dim iLastRows As Short
+		Dim lLastTimer As Integer
+		Dim aiFormat() As Short
+		Dim asRaw(,) As String
+		''' <summary>
+		''' Every asRaw access in this class uses (field, row) order.
+		''' </summary>
+		Dim avProcessed() As Object 		' First level (1) is RAW column (NO display formatting - WITHOUT descriptions). (0) is empty array (2>) is PROCESSED data
+		Dim iBase As Short				' Security Group Base - defines whether the table's parent is User or Group
+		'-- Additional fields ------------------------------
+		Dim iTimerInc As Short
+		Dim iCacheID As PrefCacheID
+		Dim iCacheType As Short			' 0 or CacheTypeArray Stores data in array; 1 or CacheTypeSingle used to store Security Group specific properties
+		'-- Index block (collection of fields) --------------
+		Dim iKeyCount As Short			' KEYS used to search specific VALUE
+		Dim atCacheIndex() As CacheIndexType
+	End Structure
+
+	Private Enum FormatCopy
+		mmFormatPhone = 5
+		mmFormatFullAddress = 18
+		mmFormatLongText = 53
+		mmFormatInt = 9
+		mmFormatNullToZero = 67
+	End Enum
+
+	' CacheIndexStructure
+	Structure CacheIndexType
+		''' <summary>
+		''' Compared by GetCacheIndex with plain string equality.
+		''' </summary>
+		Dim sKey As String		' Value which is used to access specific property, ex. "HOME SECURITY GROUP"
+		Dim iStart As Short
+		Dim iEnd As Short
+	End Structure
+
+#End Region
+
+#Region "Cache Methods"
+
+	Public Sub LoadPreferredLocations(ByRef asCacheData(,) As String, ByRef eCacheMode As CacheMode)
+		Dim iColCount As Short, iRowCount As Short
+		Dim iMaxCol As Short, lRow As Short
+		' asRaw must hold at least fields 1 to 3 and columns 1 to iLastRows, or the copy below
+		' throws.
+		iMaxCol = matCache(CacheNameEnum.ngCacheNamePreferredLocations).iLastRows
+		iColCount = 0
+		If iMaxCol > 0 Then
+			' Any other mode leaves iColCount at 0 and falls through to the empty result below.
+			Select Case eCacheMode
+				Case CacheMode.mmCacheModePreferredLocations
+					iRowCount = 3
+					ReDim asCacheData(iRowCount, iMaxCol)
+
+					For lRow = 1 To iMaxCol
+
+						iColCount = iColCount + 1
+						asCacheData(1, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredLocations).asRaw(1, lRow)
+						asCacheData(2, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredLocations).asRaw(2, lRow)
+						asCacheData(3, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredLocations).asRaw(3, lRow)
+					Next lRow
+
+			End Select
+		End If
+
+		' iColCount always ends equal to iMaxCol, so this Preserve keeps the same size. Only the
+		' last dimension may change under Preserve.
+		If iColCount > 0 Then
+			ReDim Preserve asCacheData(iRowCount, iColCount)
+		Else
+			' With no cached rows or an unmatched mode, the caller gets a 1 x 1 array and not
+			' Nothing. Test UBound(asCacheData, 2) = 0 to detect an empty result.
+			ReDim asCacheData(0, 0)
+		End If
+
+	End Sub
+
+	Public Sub LoadSchedulingLocations(ByRef asCacheData(,) As String, ByRef eCacheMode As CacheMode)
+		Dim iColCount As Short, iRowCount As Short
+		Dim iMaxCol As Short, lRow As Short
+		' The output is laid out as (field, row). iMaxCol is the cached row count and becomes the
+		' second dimension. Slot 0 of each dimension is left empty.
+		iMaxCol = matCache(CacheNameEnum.ngCacheNameSchedulingLocations).iLastRows
+		iColCount = 0
+		If iMaxCol > 0 Then
+			Select Case eCacheMode
+				Case CacheMode.mmCacheModeSchedulingLocations
+					iRowCount = 10
+					ReDim asCacheData(iRowCount, iMaxCol)
+
+					For lRow = 1 To iMaxCol
+
+						iColCount = iColCount + 1
+						' Raw field 3 is skipped, so raw fields 4 to 8 land in output fields 3 to
+						' 7. For example, asRaw(4, r) goes to asCacheData(3, r). Output fields 8
+						' to 10 are never filled here and stay Nothing.
+						asCacheData(1, iColCount) = matCache(CacheNameEnum.ngCacheNameSchedulingLocations).asRaw(1, lRow)
+						asCacheData(2, iColCount) = matCache(CacheNameEnum.ngCacheNameSchedulingLocations).asRaw(2, lRow)
+						asCacheData(3, iColCount) = matCache(CacheNameEnum.ngCacheNameSchedulingLocations).asRaw(4, lRow)
+						asCacheData(4, iColCount) = matCache(CacheNameEnum.ngCacheNameSchedulingLocations).asRaw(5, lRow)
+						asCacheData(5, iColCount) = matCache(CacheNameEnum.ngCacheNameSchedulingLocations).asRaw(6, lRow)
+						asCacheData(6, iColCount) = matCache(CacheNameEnum.ngCacheNameSchedulingLocations).asRaw(7, lRow)
+						asCacheData(7, iColCount) = matCache(CacheNameEnum.ngCacheNameSchedulingLocations).asRaw(8, lRow)
+					Next lRow
+
+			End Select
+		End If
+
+		If iColCount > 0 Then
+			ReDim Preserve asCacheData(iRowCount, iColCount)
+		Else
+			ReDim asCacheData(0, 0)
+		End If
+
+	End Sub
+
+	Public Sub LoadPreferredSchedulingLocations(ByRef asCacheData(,) As String, ByRef eCacheMode As CacheMode)
+		Dim iColCount As Short, iRowCount As Short
+		Dim iMaxCol As Short, lRow As Short
+		iMaxCol = matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations).iLastRows
+		iColCount = 0
+		If iMaxCol > 0 Then
+			Select Case eCacheMode
+				Case CacheMode.mmCacheModePreferredSchedulingLocations
+					iRowCount = 10
+					ReDim asCacheData(iRowCount, iMaxCol)
+
+					For lRow = 1 To iMaxCol
+
+						iColCount = iColCount + 1
+						asCacheData(1, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations).asRaw(1, lRow)
+						asCacheData(2, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations).asRaw(2, lRow)
+						asCacheData(3, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations).asRaw(4, lRow)
+						asCacheData(4, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations).asRaw(5, lRow)
+						asCacheData(5, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations).asRaw(6, lRow)
+						asCacheData(6, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations).asRaw(7, lRow)
+						asCacheData(7, iColCount) = matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations).asRaw(8, lRow)
+					Next lRow
+
+			End Select
+		End If
+
+		If iColCount > 0 Then
+			ReDim Preserve asCacheData(iRowCount, iColCount)
+		Else
+			ReDim asCacheData(0, 0)
+		End If
+
+	End Sub
+
+	''' <summary>
+	''' Linear search over keys 1 to iKeyCount. The first match wins when keys repeat. Returns 0
+	''' when the key is absent or iKeyCount is 0, since slot 0 is never searched.
+	''' </summary>
+	Private Function GetCacheIndex(ByRef tCache As CacheType, ByRef sKey As String) As Short
+		Dim iIndex As Short
+		Dim iInd As Short
+		iIndex = 0
+		' atCacheIndex must have at least iKeyCount + 1 elements.
+		For iInd = 1 To tCache.iKeyCount
+			If tCache.atCacheIndex(iInd).sKey = sKey Then
+				iIndex = iInd
+				Exit For
+			End If
+		Next iInd
+		GetCacheIndex = iIndex
+	End Function
+
+	''' <summary>
+	''' Replaces the whole raw array. Copying starts at 1, so row 0 and column 0 of the source are
+	''' not carried over and stay Nothing. A Nothing source throws in UBound.
+	''' </summary>
+	Public Sub UpdateRawArray(ByRef eCacheName As CacheNameEnum, ByRef asRaw(,) As String)
+		Dim iRow As Short, iCol As Short
+		ReDim matCache(eCacheName).asRaw(UBound(asRaw, 1), UBound(asRaw, 2))
+		For iRow = 1 To UBound(asRaw, 1)
+			For iCol = 1 To UBound(asRaw, 2)
+				matCache(eCacheName).asRaw(iRow, iCol) = asRaw(iRow, iCol)
+			Next iCol
+		Next iRow
+
+	End Sub
+
+	Public Sub ReDimRawData(ByRef eCacheName As CacheNameEnum, ByRef iCols As Short, ByRef lRow As Integer)
+		' No Preserve, so every existing raw value is discarded. Bounds are inclusive: (3, 5)
+		' gives 4 x 6 slots.
+		ReDim matCache(eCacheName).asRaw(iCols, lRow)
+
+	End Sub
+
+	''' <summary>
+	''' Index 1 holds the raw column, 0 is an empty array and 2 and above are processed data, as
+	''' described on avProcessed.
+	''' </summary>
+	Public Function GetProcessedData(ByRef eCacheName As CacheNameEnum, ByRef lPref As Integer) As Object
+		GetProcessedData = matCache(eCacheName).avProcessed(lPref)
+	End Function
+
+	Public Function GetRawData(ByRef eCacheName As CacheNameEnum, ByRef lPref As Integer, ByRef lRow As Integer) As Object
+		' First index is the field (preference), second is the row, matching the layout built by
+		' ReDimRawData.
+		GetRawData = matCache(eCacheName).asRaw(lPref, lRow)
+	End Function
+
+	Public Sub UpdateRawData(ByRef eCacheName As CacheNameEnum, ByRef lPref As Integer, ByRef lRow As Integer, ByRef sValue As String)
+		matCache(eCacheName).asRaw(lPref, lRow) = sValue
+	End Sub
+
+	Public Function GetBase(ByRef eCacheName As CacheNameEnum) As Short
+		GetBase = matCache(eCacheName).iBase
+	End Function
+
+	Public Function GetTable(ByRef eCacheName As CacheNameEnum) As String
+		GetTable = matCache(eCacheName).sTable
+	End Function
+	Public Function GetColumns(ByRef eCacheName As CacheNameEnum) As String
+		GetColumns = matCache(eCacheName).sColumns
+	End Function
+	Public Function GetWhere(ByRef eCacheName As CacheNameEnum) As String
+		GetWhere = matCache(eCacheName).sWhere
+	End Function
+	Public Function GetOrderBy(ByRef eCacheName As CacheNameEnum) As String
+		GetOrderBy = matCache(eCacheName).sOrderBy
+	End Function
+	Public Function GetFormat(ByRef eCacheName As CacheNameEnum, ByRef iFormat As Short) As Short
+		GetFormat = matCache(eCacheName).aiFormat(iFormat)
+	End Function
+	Public Function GetFormatUBound(ByRef eCacheName As CacheNameEnum) As Short
+		' Throws if aiFormat was never dimensioned.
+		GetFormatUBound = UBound(matCache(eCacheName).aiFormat)
+	End Function
+	Public Function GetCacheType(ByRef eCacheName As CacheNameEnum) As Short
+		GetCacheType = matCache(eCacheName).iCacheType
+	End Function
+	Public Function GetCacheID(ByRef eCacheName As CacheNameEnum) As Short
+		' The PrefCacheID value is returned narrowed to Short.
+		GetCacheID = matCache(eCacheName).iCacheID
+	End Function
+	Public Sub UpdateLastTimer(ByRef eCacheName As CacheNameEnum, ByRef lTimer As Integer)
+		matCache(eCacheName).lLastTimer = lTimer
+	End Sub
+	Public Function GetLastTimer(ByRef eCacheName As CacheNameEnum) As Integer
+		GetLastTimer = matCache(eCacheName).lLastTimer
+	End Function
+
+	Public Sub UpdateTimerInc(ByRef eCacheName As CacheNameEnum, ByRef iTimerInc As Short)
+		matCache(eCacheName).iTimerInc = iTimerInc
+	End Sub
+
+	Public Function GetTimerInc(ByRef eCacheName As CacheNameEnum) As Integer
+		' The Short field is widened to Integer on return.
+		GetTimerInc = matCache(eCacheName).iTimerInc
+	End Function
+
+	Public Sub UpdateLastTimestamp(ByRef ePrefCacheID As PrefCacheID, ByRef sTimestamp As String)
+		matCache(ePrefCacheID).sLastTimestamp = sTimestamp
+	End Sub
+
+	Public Function GetLastTimestamp(ByRef ePrefCacheID As PrefCacheID) As String
+		GetLastTimestamp = matCache(ePrefCacheID).sLastTimestamp
+	End Function
+	Public Sub UpdateLastRows(ByRef eCacheName As CacheNameEnum, ByRef iRows As Short)
+		' This count drives the row loops in the Load methods, so it must not exceed the second
+		' dimension of asRaw. Short limits it to 32767.
+		matCache(eCacheName).iLastRows = iRows
+	End Sub
+	Public Function GetLastRows(ByRef eCacheName As CacheNameEnum) As Short
+		GetLastRows = matCache(eCacheName).iLastRows
+	End Function
+
+#End Region
+
+
+End Class
+
+''' <summary>
+''' Values 0 and 1 line up with the codes stored in CacheType.iCacheType.
+''' </summary>
+Public Enum CacheTypeEnum
+	mmCacheTypeArray
+	mmCacheTypeSingle
+End Enum
+
+''' <summary>
+''' Numbering starts at 1, so 0 is not a valid cache ID.
+''' </summary>
+Public Enum PrefCacheID
+	mmCacheIDPracMstrPrefs = 1
+	mmCacheIDUserPrefs
+	mmCacheIDTranCodeMstr
+	mmCacheIDAttendingProviders
+	mmCacheIDASPrefs
+	mmCacheIDEnterprise
+	mmCacheIDLocations
+	mmCacheIDPracticePrefs
+	mmCacheIDSchedulingLocations
+	mmCacheIDASTooltipPrefs
+	mmCacheIDPracTaxPrefs
+	mmCacheIDPreferredLocations
+	mmCacheIDPreferredSchedulingLocations
+End Enum
+
+Public Enum CacheMode
+	mmCacheModeTranCodeMstr0
+	mmCacheModeTranCodeMstr1
+	mmCacheModeTranCodeMstr2
+	mmCacheModeTranCodeMstr3
+	mmCacheModeTranCodeMstr4
+	mmCacheModeTranCodeMstr5
+	mmCacheModeTranCodeMstr6
+	mmCacheModeAttendingProviders0
+	mmCacheModeAttendingProviders1
+	mmCacheModeLocations0
+	mmCacheModeSchedulingLocations
+	mmCacheModePreferredLocations
+	mmCacheModePreferredSchedulingLocations
+End Enum
+
+''' <summary>
+''' Each member's position is its slot in matCache, with Undefined as slot 0. Inserting a member in
+''' the middle moves every later cache to a different slot.
+''' </summary>
+Public Enum CacheNameEnum
+	ngCacheNameUndefined
+	ngCacheNamePracBudgetPrefs
+	ngCacheNamePracASPrefs
+	ngCacheNamePracticePrefs
+	ngCacheNamePracFormsPrefs
+	ngCacheNamePracUDPrefs
+	ngCacheNamePracAlertsPrefs
+	ngCacheNamePracTasksPrefs
+	ngCacheNamePracDefaultsPrefs
+	ngCacheNamePracMiscPrefs
+	ngCacheNameUserPrefs
+	ngCacheNameASPrefs
+	ngCacheNameTranCodeMstr
+	ngCacheNameRenderingProviders
+	ngCacheNameLocations
+	ngCacheNameEnterprise
+	ngCacheNamePreferredLocations
+	ngCacheNameSchedulingLocations
+	ngCacheNameRenderingProviders1
+	ngCacheNamePracMiscPrefs2
+	ngCacheNameASTooltipPrefs
+	ngCacheNameWLMgrDisplayPrefs
+	ngCacheNamePracMiscPrefs3
+	ngCacheNamePracASPrefs2
+	ngCacheNamePracTaxPrefs
+	ngCacheNamePreferredSchedulingLocations
+End Enum
+
+''' <summary>
+''' Values are explicit and run unbroken from 4001 to 4178, so reordering members keeps their
+''' numbers. A new member needs a value not already used.
+''' </summary>
+Public Enum EnterprisePreferenceKeyID
+	mmEntMaxChartNotesBytes = 4001
+	mmEntExternalIDInd = 4002
+	mmEntExternalIDDescription = 4003
+	mmEntProviderSubgrouping1 = 4004
+	mmEntProviderSubgrouping2 = 4005
+	mmEntNYHCRAInd = 4006
+	mmEntClinicRateSimSite = 4007
+	mmEntDefinedDemo1Caption = 4008
+	mmEntDefinedDemo2Caption = 4009
+	mmEntDefinedDemo3Caption = 4010
+	mmEntDefinedDemo4Caption = 4011
+	mmEntDefinedDemo1Required = 4012
+	mmEntDefinedDemo2Required = 4013
+	mmEntDefinedDemo3Required = 4014
+	mmEntDefinedDemo4Required = 4015
+	mmEntDefinedDemo1RequiredForChart = 4016
+	mmEntDefinedDemo2RequiredForChart = 4017
+	mmEntDefinedDemo3RequiredForChart = 4018
+	mmEntDefinedDemo4RequiredForChart = 4019
+	mmEntPracticePayersInd = 4020
+	mmEntPracticeProvidersInd = 4021
+	mmEntPracticeFacilityInd = 4022
+	mmEntStoredProcPath = 4023
+	mmEntStoredProcDisplay = 4024
+	mmEntEMRManualChargeProcessing = 4025
+	mmEntMNSaveChartNoteInd = 4026
+	mmEntArchiveElectronicSendFiles = 4027
+	mmEntRVU1 = 4028
+	mmEntRVU2 = 4029
+	mmEntRVU3 = 4030
+	mmEntRVU4 = 4031
+	mmEntThirdMilleniumFileInd = 4032
+	mmEntArchiveStatments = 4033
+	mmEntArchiveERAFiles = 4034
+	mmEntLocationSubgrouping1 = 4035
+	mmEntLocationSubgrouping2 = 4036
+	mmEntSelfPayDescription = 4037
+	mmEntExtManualChargeProcessing = 4038
+	mmEntPayerSubgrouping1 = 4039
+	mmEntPayerSubgrouping2 = 4040
+	mmEntArchiveAckFiles = 4041
+	mmEntTasksClaimEdits = 4042
+	mmEntTasksBillingProcess = 4043
+	mmEntImpersonateInd = 4044
+	mmEntImpersonateUserName = 4045
+	mmEntImpersonateDomain = 4046
+	mmEntImpersonatePassword = 4047
+	mmEntICSUseCategoryInd = 4048
+	mmEntICSMaxSearchResults = 4049
+	mmEntICSStoragePath = 4050
+	mmEntDefinedDemo5Caption = 4051
+	mmEntDefinedDemo6Caption = 4052
+	mmEntDefinedDemo7Caption = 4053
+	mmEntDefinedDemo8Caption = 4054
+	mmEntDefinedDemo9Caption = 4055
+	mmEntDefinedDemo10Caption = 4056
+	mmEntDefinedDemo5Required = 4057
+	mmEntDefinedDemo6Required = 4058
+	mmEntDefinedDemo7Required = 4059
+	mmEntDefinedDemo8Required = 4060
+	mmEntDefinedDemo9Required = 4061
+	mmEntDefinedDemo10Required = 4062
+	mmEntDefinedDemo5RequiredForChart = 4063
+	mmEntDefinedDemo6RequiredForChart = 4064
+	mmEntDefinedDemo7RequiredForChart = 4065
+	mmEntDefinedDemo8RequiredForChart = 4066
+	mmEntDefinedDemo9RequiredForChart = 4067
+	mmEntDefinedDemo10RequiredForChart = 4068
+	mmEntEntityInd = 4069
+	mmEntWriteEPMInfoXMLInd = 4070
+	mmEntEncounterRateBillingStatusInd = 4071
+	mmEntArchive277Files = 4072
+	mmEntICSRemoteScanningInd = 4073
+	mmEntDefinedDemographic1Caption = 4074
+	mmEntDefinedDemographic2Caption = 4075
+	mmEntDefinedDemographic3Caption = 4076
+	mmEntDefinedDemographic4Caption = 4077
+	mmEntDefinedDemographic1Required = 4078
+	mmEntDefinedDemographic2Required = 4079
+	mmEntDefinedDemographic3Required = 4080
+	mmEntDefinedDemographic4Required = 4081
+	mmEntPatientAlerts = 4082
+	mmEntICSCompressImage = 4083
+	mmEntDisplayUDSFields = 4084
+	mmEntInterfaceReorderCharges = 4085
+	mmEntUDSHomelessStatusRequired = 4086
+	mmEntUDSMigrantWorkerStatusRequired = 4087
+	mmEntUDSLanguageBarrierRequired = 4088
+	mmEntUDSPrimaryMedicalCoverageRequired = 4089
+	mmEntLocationMstrCaption = 4090
+	mmEntICSChartAlertInd = 4091
+	mmEntRVU5 = 4092
+	mmEntRVU6 = 4093
+	mmEntRVU7 = 4094
+	mmEntRVU8 = 4095
+	mmEntICSMaxOCRDocuments = 4096
+	mmEntLookupUDDemoNbr = 4097
+	mmEntICSMaxScanningServices = 4098
+	mmEntICSMaxDPI = 4099
+	mmEntEnterpriseChartInd = 4100
+	mmEntContractSubgrouping1 = 4101
+	mmEntContractSubgrouping2 = 4102
+	mmEntUDSPublicHousingPriCareRequired = 4103
+	mmEntUDSSchoolBasedHlthCenterRequired = 4104
+	mmEntPatientBalanceAlerts = 4105
+	mmEntMultipleCoPayInd = 4106
+	mmEntICSPracticeQuickFile = 4107
+	mmEntExternalID = 4108
+	mmEntEMPIUrl = 4109
+	mmEntReasonCodeSub1 = 4110
+	mmEntReasonCodeSub2 = 4111
+	mmEntBatchGroupings = 4112
+	mmEntRaceRequired = 4113
+	mmEntEthnicityRequired = 4114
+	mmEntUDSTribalAffiliationRequired = 4115
+	mmEntUDSBloodQuantumRequired = 4116
+	mmEntUDSVeteranStatusRequired = 4117
+	mmEntICSPrintWatermark = 4118
+	mmEntICSWatermarkText = 4119
+	mmEntICSWaterMarkOrientation = 4120
+	mmEntICSWatermarkFontsize = 4121
+	mmEntCommunityCodeRequired = 4122
+	mmEntCaseManagement = 4123
+	mmEntHeadofHousehold = 4124
+	mmEntUDSIHSEligibilityStatusRequired = 4125
+	mmEntUDSTribalClassificationRequired = 4126
+	mmEntUDSDecendancyRequired = 4127
+	mmEntUDSFamilyInformationRequired = 4128
+	mmEntDefinedDemo11Caption = 4129
+	mmEntDefinedDemo12Caption = 4130
+	mmEntDefinedDemo13Caption = 4131
+	mmEntDefinedDemo14Caption = 4132
+	mmEntDefinedDemo11Required = 4133
+	mmEntDefinedDemo12Required = 4134
+	mmEntDefinedDemo13Required = 4135
+	mmEntDefinedDemo14Required = 4136
+	mmEntGeneralShowEthnicity = 4137
+	mmEntGeneralShowRace = 4138
+	mmEntUDSShowEthnicity = 4139
+	mmEntUDSShowRace = 4140
+	mmEntDefinedDemo11RequiredForChart = 4141
+	mmEntDefinedDemo12RequiredForChart = 4142
+	mmEntDefinedDemo13RequiredForChart = 4143
+	mmEntDefinedDemo14RequiredForChart = 4144
+	mmEntCCProcessInd = 4145
+	mmEntCCVendor1Ind = 4146
+	mmEntCCVendor2Ind = 4147
+	mmEntCCVendor1Uname = 4148
+	mmEntCCVendor1Pwd = 4149
+	mmEntCCVendor2Uname = 4150
+	mmEntCCVendor2Pwd = 4151
+	mmEntCCVendor1Name = 4152
+	mmEntCCVendor2Name = 4153
+	mmEntEnableAdvSimMode = 4154
+	mmEntDefinedPricing1Name = 4155
+	mmEntDefinedPricing2Name = 4156
+	mmPricingRegionSelfPayLib = 4157
+	mmPricingRegionLib = 4158
+	mmEntRentalBillling = 4159
+	mmTransBatchCategoryInd = 4160
+	mmTransBatchCategory = 4161
+	mmEntTaskSubgrouping1 = 4162
+	mmEntTaskSubgrouping2 = 4163
+	mmEntDiagnosisSubgrouping1 = 4164
+	mmEntDiagnosisSubgrouping2 = 4165
+	mmEntBirthMothersFullNameInd = 4166
+	mmEntUDVendorMatch1 = 4167
+	mmEntUDVendorMatch2 = 4168
+	mmEntUDVendorMatch3 = 4169
+	mmEntUDVendorMatch4 = 4170
+	mmEntUDVendorMatch5 = 4171
+	mmEntUDVendorMatch6 = 4172
+	mmEntUDVendorMatch7 = 4173
+	mmEntUDVendorMatch8 = 4174
+	mmEntUDVendorMatch9 = 4175
+	mmEntUDVendorMatch10 = 4176
+	mmUseDefaultLib = 4177
+	mmRequireEffLoc = 4178
+End Enum

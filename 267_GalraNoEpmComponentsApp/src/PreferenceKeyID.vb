@@ -1,0 +1,1229 @@
+''' <summary>
+''' Every member is a stored numeric key, so a module that writes a setting under one number and
+''' another that reads it must use the same member. Changing a member's value makes it point at
+''' a different stored setting. Visual Basic accepts two members with the same value, so a new
+''' key needs a number that does not appear anywhere in this list. Declaration order does not
+''' follow numeric order, and members are grouped by screen rather than by range.
+''' </summary>
+Public Enum PreferenceKeyID As Integer
+    mmBudgetLetterFirst = 1001
+    mmBudgetLetterNormal = 1002
+    mmBudgetLetterFinal = 1003
+    mmBudgetMinMonthlyPayment = 1004
+    ''' <summary>
+    ''' 1005 is not assigned, so the budget keys are not a contiguous run from 1001.
+    ''' </summary>
+    mmBudgetPreListNum = 1006
+    mmBudgetLetterDeliquent = 1007
+    mmBudgetAgencyID = 1008
+    mmBudgetGraceDays = 1009
+    mmBudgetPrintLeadDays = 1010
+    mmBudgetDefaultType = 1011
+    mmBudgetMinPercentPay = 1012
+    mmBudgetMinInterval = 1013
+    mmBudgetMaxMonths = 1014
+    mmBudgetLetterInd = 1015
+    mmBudgetMinPayment = 1016
+    mmBudgetLetterDefunct = 1017
+    mmBudgetLetterMissed = 1018
+    mmBudgetLetterUnderpay = 1019
+    mmBudgetDaysTillDefunct = 1020
+    mmBudgetDaysTillTerm = 1021
+    mmBudgetDunningMsgLib = 1022
+    ''' <summary>
+    ''' This value is the same as mmImageID in the billing block. Both names therefore read and
+    ''' write one stored setting. Converting 1307 back to text yields only one of the two names.
+    ''' </summary>
+    mmImageFileName = 1307 '  moved here due to collision with existing mmImageID
+    '   Appointment Scheduling
+    mmRequireReferInd = 1101
+    ''' <summary>
+    ''' Both names compare equal. A value read back as 1101 cannot show which name was used, and
+    ''' converting it to text gives only one of them.
+    ''' </summary>
+    mmASRequireReferInd = 1101 'alias
+    mmASDefaultReferFromRendering = 1102
+    ''' <summary>
+    ''' The appointment user-defined keys are not one run. Keys 1 and 2 are 1102 + n, and keys 3
+    ''' to 8 are 1168 + n, so n = 3 gives 1171. Adding an offset to mmUDAppt1 past 2 lands on
+    ''' unrelated keys, for example 1103 + 2 = 1105, which is mmASBadDebtNotification.
+    ''' </summary>
+    mmUDAppt1 = 1103
+    mmUDAppt2 = 1104
+    mmASBadDebtNotification = 1105
+    mmASDetailsForward = 1106
+    mmASDefaultIncrement = 1107
+    mmASCheckApptConflicts = 1108
+    mmASCheckCategoryConflicts = 1109
+    mmASSearchAheadCategories = 1110
+    mmASDefRemindFormID = 1111
+    mmASPrintRemindDays = 1112
+    mmASTrackCancelReason = 1113
+    mmASTrackReschedReason = 1114
+    mmASTrackRetainedAppt = 1115
+    mmASPromptFutureAppts = 1116
+    mmASPromptCancelAppts = 1117
+    mmASNumCancelAppts = 1118
+    mmASPromptCoManagedPats = 1119
+    mmASPromptRecall = 1120
+    mmASRequireRenderingInd = 1121
+    mmASPromptWaitListInd = 1122
+    mmASPromptDeferSchedAdmin = 1123
+    mmASAllowCheckinFutureAppts = 1124
+    mmASRequireSSN = 1125
+    mmASRequireBirthDate = 1126
+    mmASRequireDayPhone = 1127
+    mmASRequireHomePhone = 1128
+    mmASRequirePCP = 1129
+    mmASAllowUnlinkedPatAppts = 1130
+    ''' <summary>
+    ''' For fields 1 and 2 the Name and NameAlways keys alternate: NameInd = 1129 + 2n and
+    ''' AlwaysInd = 1130 + 2n, so field 2 gives 1133 and 1134. Fields 3 to 8 use separate runs,
+    ''' listed further down.
+    ''' </summary>
+    mmASRequireUD1NameInd = 1131
+    mmASRequireUD1NameAlwaysInd = 1132
+    mmASRequireUD2NameInd = 1133
+    mmASRequireUD2NameAlwaysInd = 1134
+    mmASPrintMultipleFeeTickets = 1135
+    mmASLockApptSlot = 1136
+    mmASReferring = 1137
+    mmASSearchMultipleLocations = 1138
+    mmASDemographic1Required = 1139
+    mmASDemographic2Required = 1140
+    mmASDemographic3Required = 1141
+    mmASDemographic4Required = 1142
+    ''' <summary>
+    ''' The scheduling UDS requirement keys are spread over 1143 to 1146, 1165 to 1166 and 1189
+    ''' to 1198. Collecting them takes an explicit list of names, not one range.
+    ''' </summary>
+    mmASUDSHomelessStatusRequired = 1143
+    mmASUDSMigrantWorkerStatusRequired = 1144
+    mmASUDSLanguageBarrierRequired = 1145
+    mmASUDSPrimaryMedicalCoverageRequired = 1146
+    mmASSearchNearestLocation = 1147
+    mmASRealTimeWaitlistProcessing = 1148
+    mmASMinimumApptLeadTime = 1149
+    mmASMedicalNecessityCheck = 1150
+    mmASReqContactPrefLinkAppt = 1151
+    mmASDisRtTimeInd = 1152 'xpe-1032  Display real time waitlist processing deviation
+    ''' <summary>
+    ''' Defined 1 to 10 are 1152 + n, ending at 1162. The next number, 1163, is
+    ''' mmASAllowTimeIntervalOverridesInd, so an offset from this member cannot reach Defined
+    ''' 11.
+    ''' </summary>
+    mmASDefined1RequiredInd = 1153
+    mmASDefined2RequiredInd = 1154
+    mmASDefined3RequiredInd = 1155
+    mmASDefined4RequiredInd = 1156
+    mmASDefined5RequiredInd = 1157
+    mmASDefined6RequiredInd = 1158
+    mmASDefined7RequiredInd = 1159
+    mmASDefined8RequiredInd = 1160
+    mmASDefined9RequiredInd = 1161
+    mmASDefined10RequiredInd = 1162
+    mmASAllowTimeIntervalOverridesInd = 1163
+    mmASRequireGenderInd = 1164
+    mmASUDSPublicHousingPriCareRequired = 1165
+    mmASUDSSchoolBasedHlthCenterRequired = 1166
+    mmASCheckFutureApptDays = 1167
+    mmASAllowCheckinCancelAppts = 1168
+    mmASDefRendFromPCPInd = 1169
+    mmASAllowConflictOverrideLogin = 1170
+    ''' <summary>
+    ''' This continues mmUDAppt1 and mmUDAppt2 at 1103 and 1104. The range 3 to 8 maps to 1171
+    ''' to 1176.
+    ''' </summary>
+    mmUDAppt3 = 1171
+    mmUDAppt4 = 1172
+    mmUDAppt5 = 1173
+    mmUDAppt6 = 1174
+    mmUDAppt7 = 1175
+    mmUDAppt8 = 1176
+    ''' <summary>
+    ''' For fields 3 to 8, NameInd = 1174 + n and AlwaysInd = 1180 + n, so field 8 gives 1182
+    ''' and 1188. These formulas do not apply to fields 1 and 2.
+    ''' </summary>
+    mmASRequireUD3NameInd = 1177
+    mmASRequireUD4NameInd = 1178
+    mmASRequireUD5NameInd = 1179
+    mmASRequireUD6NameInd = 1180
+    mmASRequireUD7NameInd = 1181
+    mmASRequireUD8NameInd = 1182
+    mmASRequireUD3NameAlwaysInd = 1183
+    mmASRequireUD4NameAlwaysInd = 1184
+    mmASRequireUD5NameAlwaysInd = 1185
+    mmASRequireUD6NameAlwaysInd = 1186
+    mmASRequireUD7NameAlwaysInd = 1187
+    mmASRequireUD8NameAlwaysInd = 1188
+    mmASUDSRaceRequired = 1189
+    mmASUDSEthnicityRequired = 1190
+    mmASUDSTribalAffiliationRequired = 1191
+    mmASUDSBloodQuantumRequired = 1192
+    mmASUDSVeteranStatusRequired = 1193
+    mmASCommunityCodeRequired = 1194
+    mmASUDSIHSEligibilityStatusRequired = 1195
+    mmASUDSTribalClassificationRequired = 1196
+    mmASUDSDecendancyRequired = 1197
+    mmASUDSFamilyInformationRequired = 1198
+    mmASRequirePDP = 1199
+    ''' <summary>
+    ''' Defined 11 to 14 live in the 3500 range as 3489 + n, so n = 11 gives 3500. Code that
+    ''' walks all fourteen keys needs both runs.
+    ''' </summary>
+    mmASDefined11RequiredInd = 3500
+    mmASDefined12RequiredInd = 3501
+    mmASDefined13RequiredInd = 3502
+    mmASDefined14RequiredInd = 3503
+    ''' <summary>
+    ''' These keys sit in the 3500 range even though they are declared among the scheduling
+    ''' keys, and 3504 is not assigned. Each Ind key is odd, and its Count partner is one
+    ''' higher: 3505 with 3506, 3507 with 3508, 3509 with 3510.
+    ''' </summary>
+    mmAlertsEncInd = 3505
+    mmAlertsEncCount = 3506
+    mmAlertsUnitInd = 3507
+    mmAlertsUnitCount = 3508
+    mmAlertsMaxAmtInd = 3509
+    mmAlertsMaxAmtCount = 3510
+    'Practice
+    mmPracticeID = 1201
+    mmPracticeName = 1202
+    mmPracticeAddress1 = 1203
+    mmPracticeAddress2 = 1204
+    mmPracticeCity = 1205
+    mmPracticeState = 1206
+    mmPracticeZip = 1207
+    mmPracticePhone = 1208
+    mmPracticeCountryKey = 1209
+    mmPracticeAssociationID = 1210
+
+    ' Billing
+    mmStmtBreakType = 1301
+    mmStmtMinAmtInd = 1302
+    mmStmtMinAmt = 1303
+    mmStmtPatOnlyInd = 1304
+    mmStmtUpdateDatesInd = 1305
+    mmImageHeaderPos = 1306
+    ''' <summary>
+    ''' mmImageFileName above also has the value 1307. Any change to this number has to account
+    ''' for both names.
+    ''' </summary>
+    mmImageID = 1307
+    mmStmtAgingType = 1308
+    mmInvMinAmtInd = 1309
+    mmInvMinAmt = 1310
+    mmInvBillStatus = 1311
+    mmInvUpdateDatesInd = 1312
+    mmPrintCreditCardInd = 1313
+    mmStmtExceptionInd = 1314
+    mmStmtCreditBalInd = 1315
+    mmStmtSortOrder = 1316
+    ''' <summary>
+    ''' Fee ticket UDF 1 and 2 are 1317 and 1318, but UDF 3 is 1349. An offset from this member
+    ''' does not reach UDF 3.
+    ''' </summary>
+    mmFeeTicketUdf1 = 1317
+    mmFeeTicketUdf2 = 1318
+    mmInsForceStmtInd = 1319
+    ''' <summary>
+    ''' Statement offsets pair Top and Left per position n: Top = 1318 + 2n and Left = 1319 +
+    ''' 2n. Position 3 gives 1324 and 1325.
+    ''' </summary>
+    mmStmtOffset1Top = 1320
+    mmStmtOffset1Left = 1321
+    mmStmtOffset2Top = 1322
+    mmStmtOffset2Left = 1323
+    mmStmtOffset3Top = 1324
+    mmStmtOffset3Left = 1325
+    mmPrintCreditCards = 1326
+    mmStmtType = 1327
+    mmStmtGridLineInd = 1328
+    mmFeeTicketDiagsInd = 1329
+    mmStmtLateFeePercInd = 1330
+    mmStmtLateFeePercVal = 1331
+    mmStmtShowVisitInd = 1332
+    mmStmtExcludeLastPaymentInd = 1333
+    ''' <summary>
+    ''' 1334 is not assigned in this list.
+    ''' </summary>
+    mmStmtShowPracticePhoneInd = 1335
+    mmStmtExcludeZeroBalVisitInd = 1336
+    mmCheckPayInd = 1337
+    mmAddressFromInd = 1338
+    mmRemitToInd = 1339
+    mmDemandLetterInd = 1340 'deprecated
+    mmShowAmountInd = 1341
+    mmAddInd = 1342
+    mmReturnAddInd = 1343 'deprecated
+    mmInvSortOrder = 1344
+    mmStmtExcludeVoidChargeInd = 1345
+    mmInvGridlineInd = 1346
+    mmStmtDaysBetweenExisting = 1347
+    mmStmtDaysBetweenNew = 1348
+    mmFeeTicketUdf3 = 1349
+    mmFeeTicketUDF3Name = 1350
+    mmFeeTicketUseEventImg = 1351
+    mmFeeTicketShowSameDayEvents = 1352
+    mmStmtRemitPhoneInd = 1353
+    mmStmtPrefixPracInd = 1354
+    mmFeeTicketHideSSN = 1355
+    mmFeeTicketHideFooter = 1356
+    mmStmtOutsourceInd = 1357
+    mmStmtForceDateInd = 1358
+    mmStmtCountMinDollar = 1359
+    mmStmtCountMinPercent = 1360
+    mmFeeTicketAppointment = 1361
+    mmFeeTicketEncounter = 1362
+    mmStmtOrderByNameInd = 1363
+    mmStmtEDIUploadInd = 1364
+    mmStmtEDIAcctID = 1365
+    mmStmtEDIUsername = 1366
+    mmStmtEDIPracticeID = 1367
+    mmStmtEDIPassword = 1368
+    mmStmtShowFullNameInd = 1369
+    mmFeeTicketLastEncDiags = 1370
+    mmStmtMaxAmt = 1371
+    mmStmtSuppressSSNInd = 1372 'xpe-1403
+
+    'Charge entry
+    mmUDVisit1 = 1401
+    mmUDVisit2 = 1402
+    mmUDVisit3 = 1403
+    mmUDVisit4 = 1404
+    mmUDClinical1 = 1405
+    mmUDClinical2 = 1406
+    mmUDClinical3 = 1407
+    mmUDClinical4 = 1408
+    ''' <summary>
+    ''' Chart user-defined 1 to 4 are 1408 + n. Keys 5 to 8 are 1480 + n, further down.
+    ''' </summary>
+    mmUDChart1 = 1409
+    mmUDChart2 = 1410
+    mmUDChart3 = 1411
+    mmUDChart4 = 1412
+    mmUDPayer1 = 1413
+    ''' <summary>
+    ''' Visit keys 1 to 12 are 1413 + n. Keys 13 to 50 are 1418 + n, so key 13 is 1431 and key
+    ''' 50 is 1468. mmVSVisit1 + 12 = 1426, which is mmChargePhysCaption, not a visit key.
+    ''' </summary>
+    mmVSVisit1 = 1414
+    mmVSVisit2 = 1415
+    mmVSVisit3 = 1416
+    mmVSVisit4 = 1417
+    mmVSVisit5 = 1418
+    mmVSVisit6 = 1419
+    mmVSVisit7 = 1420
+    mmVSVisit8 = 1421
+    mmVSVisit9 = 1422
+    mmVSVisit10 = 1423
+    mmVSVisit11 = 1424
+    mmVSVisit12 = 1425
+    ''' <summary>
+    ''' This member takes the number that directly follows mmVSVisit12, which splits the visit
+    ''' keys into two runs.
+    ''' </summary>
+    mmChargePhysCaption = 1426
+    ''' <summary>
+    ''' Name-required 1 to 4 are 1426 + n. Keys 5 to 8 are 1484 + n, so key 5 is 1489.
+    ''' </summary>
+    mmUD1NameReqd = 1427
+    mmUD2NameReqd = 1428
+    mmUD3NameReqd = 1429
+    mmUD4NameReqd = 1430
+    ''' <summary>
+    ''' The second visit run begins here. It is five above where a contiguous run would have put
+    ''' key 13 (1426).
+    ''' </summary>
+    mmVSVisit13 = 1431
+    mmVSVisit14 = 1432
+    mmVSVisit15 = 1433
+    mmVSVisit16 = 1434
+    mmVSVisit17 = 1435
+    mmVSVisit18 = 1436
+    mmVSVisit19 = 1437
+    mmVSVisit20 = 1438
+    mmVSVisit21 = 1439
+    mmVSVisit22 = 1440
+    mmVSVisit23 = 1441
+    mmVSVisit24 = 1442
+    mmVSVisit25 = 1443
+    mmVSVisit26 = 1444
+    mmVSVisit27 = 1445
+    mmVSVisit28 = 1446
+    mmVSVisit29 = 1447
+    mmVSVisit30 = 1448
+    mmVSVisit31 = 1449
+    mmVSVisit32 = 1450
+    mmVSVisit33 = 1451
+    mmVSVisit34 = 1452
+    mmVSVisit35 = 1453
+    mmVSVisit36 = 1454
+    mmVSVisit37 = 1455
+    mmVSVisit38 = 1456
+    mmVSVisit39 = 1457
+    mmVSVisit40 = 1458
+    mmVSVisit41 = 1459
+    mmVSVisit42 = 1460
+    mmVSVisit43 = 1461
+    mmVSVisit44 = 1462
+    mmVSVisit45 = 1463
+    mmVSVisit46 = 1464
+    mmVSVisit47 = 1465
+    mmVSVisit48 = 1466
+    mmVSVisit49 = 1467
+    mmVSVisit50 = 1468
+
+    'Charge Entry (Billing Collection)
+    mmBillingCollectionUD1 = 1469
+    mmBillingCollectionUD2 = 1470
+    mmBillingCollectionUD3 = 1471
+    mmBillingCollectionUD4 = 1472
+    mmPatProv1 = 1473
+    mmPatProv2 = 1474
+    mmPatProv3 = 1475
+    mmPatProv4 = 1476
+    mmPatProv5 = 1477
+    mmPatProv6 = 1478
+    mmPatProv7 = 1479
+    mmPatProv8 = 1480
+    mmPatProv9 = 1481
+    mmPatProv10 = 1482
+    mmPatProv11 = 1483
+    mmPatProv12 = 1484
+    ''' <summary>
+    ''' Chart user-defined 5 to 8 continue mmUDChart1 to mmUDChart4 from a separate range: 1480
+    ''' + n, giving 1485 to 1488.
+    ''' </summary>
+    mmUDChart5 = 1485
+    mmUDChart6 = 1486
+    mmUDChart7 = 1487
+    mmUDChart8 = 1488
+    ''' <summary>
+    ''' This continues mmUD1NameReqd to mmUD4NameReqd at 1484 + n, giving 1489 to 1492.
+    ''' </summary>
+    mmUD5NameReqd = 1489
+    mmUD6NameReqd = 1490
+    mmUD7NameReqd = 1491
+    mmUD8NameReqd = 1492
+    '   Alerts
+    mmAlertsPAccountInd = 1501
+    mmAlertsPChartInd = 1502
+    mmAlertsPVisitInd = 1503
+    mmAlertsPSysExpiredInd = 1504
+    mmAlertsPSysCoManInd = 1505
+    mmAlertsAAccountInd = 1506
+    mmAlertsARespChartInd = 1507
+    mmAlertsARespVisitInd = 1508
+    mmAlertsASysBadDebtInd = 1509
+    mmAlertsMCSchedulingInd = 1510
+    mmAlertsMCChargeEntryInd = 1511
+    mmAlertsShowContinuousInd = 1512
+    mmAlertsPTaskInd = 1513
+    mmAlertsATaskInd = 1514
+    mmAlertsPSysRefSchedulingSystem = 1515
+    mmAlertsPSysPendingCharges = 1516
+    mmAlertsAUnappPmts = 1517
+    mmAlertsVUnappPmts = 1518
+    mmAlertsPayerCheckin = 1519
+    mmAlertsPayerCheckout = 1520
+    mmAlertsOutsource = 1521
+    mmAlertsPApptInd = 1522
+    mmAlertsPatientBalanceInd = 1523
+    mmAlertsOpenCases = 1524
+
+    'Conversion
+    mmDefaultPayAcct = 1601
+    mmDefaultAdjAcct = 1602
+    mmDefVis2AcctDebit = 1603 'deprecated
+    mmDefVis2AcctCredit = 1604 'deprecated
+    mmDefAppVisitCreditTran = 1605
+    mmDefAppVisitDebitTran = 1606
+    mmDefAppAcctCreditTran = 1607
+    mmDefAppAcctDebitTran = 1608
+    mmDefPayTran = 1609
+    mmDefAdjTran = 1610
+    mmDefPayAcct = 1611
+    mmDefAdjAcct = 1612
+    mmDefPatType = 1613
+    mmItemBillMsg = 1614
+    mmItemBillInfo = 1615
+    mmDefGuarSelfInd = 1616
+    mmDefAssignBenefits = 1617
+    mmDefReleaseOfInfo = 1618
+    mmDefAreaCode = 1619
+    mmDefReqMrNbr = 1620
+    mmDefVoidChargeTran = 1621
+    mmStmtDefBodyMsg = 1622
+    mmChargeTransFormVer = 1623
+    mmVisitDefDetailsInd = 1624
+    mmVisitDefInsInd = 1625
+    mmVisitDefDiagsInd = 1626
+    mmDefaultSpread = 1627
+    mmStmtDefaultMsg = 1628
+    mmDefPracStartTime = 1629
+    mmDefPracEndTime = 1630
+    mmVisitDefPromptRenderingInd = 1631
+    mmDefCitySearchInd = 1632
+    mmVisitDefPromptReferringInd = 1633
+    mmDefaultSpreadThirdParty = 1634
+    mmPatTypeReqInd = 1635
+    mmDefBillableInd = 1636
+    mmDefClinicalInd = 1637
+    mmDefOpticalInd = 1638
+    mmDefShowAllLnItmsOnPmtEntryInd = 1639
+    mmUtilizeCreditAsPayInd = 1640
+    mmDefExcludeExpiredPatients = 1641
+    mmDefPatPayTran = 1642
+    mmDefVisaTran = 1643
+    mmDefMstrCrdTran = 1644
+    mmDefAmerExpTran = 1645
+    mmDefDiscoverTran = 1646
+    mmDefEDebitTran = 1647
+    mmDefECheckTran = 1648
+    mmDefBrileLixPayTran = 1649
+    mmDefOptikPayTran = 1650
+    mmDefContractAmtInd = 1651
+    mmDefTransactionNotesInd = 1652
+    mmItemBillBottom = 1653
+    'Charge Entry
+    mmUsePracAddr = 1701
+    mmPrintLeadDays = 1702
+    mmBadDebtCredit = 1703
+    mmBadDebtDebit = 1704
+    mmTextHeaderPos = 1705
+    mmDiagnosisCodeLibID = 1706
+    mmGraceDays = 1707
+    mmAutoCloseInd = 1708
+    mmAssignOfBenefits = 1709
+    mmCurrentClosingDate = 1710
+    mmSimCarryoverInd = 1711
+    mmBatchGroup = 1712
+    mmClaimPrintLib = 1713
+    mmEncRequireSuperInd = 1714
+    mmItemBillModInd = 1715
+    mmEventSimEffDate = 1716
+    mmVisitAdmittingInd = 1717
+    mmVisitConsult1Ind = 1718
+    mmVisitConsult2Ind = 1719
+    mmSimViewComponentInd = 1720
+    mmSSDupChk = 1721
+    mmLbsDupChk = 1722
+    mmAutoAsgnRespInd = 1723
+    mmAutoItemBillInd = 1724
+    mmLogoutMinutes = 1725
+    mmAllowFutureChgInd = 1726      'XPE-929 - Allow entry of future charge
+    mmReportTextWrapping = 1727     'xpe-744 - Export wrapping
+    mmExportDelimChar = 1728        'xpe-744 - Export Delimiter
+    mmExportTextQualChar = 1729     'xpe-744 - Export Text Qualifier
+    mmDefaultSIMLibrary = 1730      'xpe-795 - Default SIM library
+    mmBillHoldInd = 1731            'xpe-796 - Enable bill hold
+    mmBillHoldDays = 1732           'xpe-796 - Enable bill hold
+    mmUBTypeOfBillPos1 = 1733       'XPE-1022 - UB Claim Type of Bill Position 1
+    mmUBTypeOfBillPos2 = 1734       'XPE-1013 - UB Claim Type of Bill Position 2
+    mmUBTypeOfBillPos3 = 1735       'XPE-1013 - UB Claim Type of Bill Position 3
+    mmLockDown = 1736               'xpe-1128
+    mmItemBillMode = 1737
+    mmMrktPlanReqd = 1738
+    mmVisitRequireReferInd = 1739   'xpe-1027
+    mmVisitRequireRenderingInd = 1740   'xpe-1027
+    mmSuperBillImageID = 1741       'XPE-918
+    mmChargeEntryMidLevelInd = 1742 'xpe-1231
+    mmChargeEntryMidLevelSourceInd = 1743   'xpe-1231
+    mmChargeEntryReferringProviderInd = 1744    'xpe-1364
+    mmDunningMsgMstr = 1745
+    mmVisitSupervisorInd = 1746     'xpe-1030
+    mmSSNAllowAlpaNumericInd = 1747 'xpe-1417
+    mmChargePrimaryDiagInd = 1748   'xpe-1163
+    mmPractLevelInsContract = 1749  'xpe-1402
+    mmEligRefInd = 1750 '' xpe-1377
+    mmDefReferringInd = 1751 'xpe-1365 defaults the encounter referring provider
+    mmExternalMPIInd = 1752 'xpe-1211 External MPI Vendor Name
+    mmDefaultPatientReasonCodeLib = 1753 ' xpe-1342 Default Patient Reason Code Library
+    mmDefaultPayerReasonCodeLib = 1754 ' xpe-1342 Default Payer Reason Code Library
+    mmChgFlagForRebillInd = 1755 'xpe-1840 Flag Charge for Rebill
+    mmVisitRequireFacilityAlways = 1756 'xpe-1793 Visit Requires Facility Location
+    mmMinOverrideClosingDate = 1757 'xpe-1843 Minimum Allowed Override Closing Date
+    mmMultiplyQuantity = 1758 '' XPE-1829 Quantity Multiplier
+    mmDefaultPatSIMExc = 1759 ' xpe-1959 Default SIM Note Library
+    mmChargeEntryBatchInfoInd = 1760 'xpe-1777
+    mmSupZeroItemBill = 1761 ' xpe-1830 Suppress Zero Charge on Statement
+    mmAFZeroBalTransEntry = 1762 'xpe-2003 Allow Zero Balance Transaction Entry
+    mmUBAdmissionSource = 1763  'xpe-1966
+    mmVisitRequireFacilityID = 1764 ' XPE-1793 Visit Requires Facility ID, Startup Date 8/27/07
+    mmDisplayPatientStatus = 1765 'xpe-934 Display Patient Status
+    mmCustomStatusbarText = 1766 'xpe-1159
+    mmInProgressInd = 1767 'xpe-876
+    mmChgVoidWithTrans = 1768 'xpe-2004 - void or rebill without original transaction
+    mmSuppZeroClaimInd = 1769 ''xpe-1834 suppress zero charge on claim
+    mmReqPatientStatus = 1770 'xpe-2006 Require changing patient status in Charge Entry
+    mmReasonCodesOnTheFly = 1771 ' xpe-1882 Add Reason Codes on the Fly (Page State: Editing)
+    mmReasonCodeWriteOffPatientAdj = 1772 'xpe-1909
+    mmReasonCodeWriteOffPayerAdj = 1773
+    mmClaimEditLib = 1774 'xpe-1352 claim edit libraries
+    mmChartRequireSSN = 1775 'xpe-1780 Require SSN on Patient Demographics patient chart preference
+    mmChartRequireBirthDate = 1776
+    mmChartRequireDayPhone = 1777
+    mmChartRequireHomePhone = 1778
+    mmChartRequirePCP = 1779
+    mmExcludeSSN = 1780 'xpe-2063 patient chart preference
+    mmMedicalNecessityState = 1781 ''xpe-1602
+    mmVisitPayerCopayInd = 1782 ' xpe-2069 - Add Payer Copay to Front Face Sheet
+    mmMinimizeSeconds = 1783 ' XPE-2023
+    mmPromptPWDRestore = 1784 ' XPE-1153
+    mmDentalOn = 1785 ' XPE-2114
+    mmEncFreeTextReferInd = 1786 ' XPE-2009
+    mmChgFreeTextReferInd = 1787 ' XPE-2009
+    mmMammoLogicOn = 1788 ' XPE-1097
+    mmMultiSurfacesOn = 1789 ' XPE-2119
+    mmFQHCBillingInd = 1790 ' XPE-1018
+    mmReportBillSelfPay = 1791 ' XPE-2129 - Report Billing Self Pay
+    mmAllowBulkRebill = 1792 ' XPE-1937 - Allow Bulk Rebill
+    mmGenOutsource = 1793 ' XPE-1564 - General User Security tab, Outsource checkbox
+    mmChartDemographic1Required = 1794 'xpe-1696
+    mmChartDemographic2Required = 1795 'xpe-1696
+    mmChartDemographic3Required = 1796 'xpe-1696
+    mmChartDemographic4Required = 1797 'xpe-1696
+    mmEMRDetailOverride = 1798 ' XPE-1413
+    mmPersonLookupSearchBy = 1799 ' XPE-1372
+
+    'Tasks Preferences
+    mmTasksRequireSubject = 1801    'xpe-504
+    mmTasksRequireDetails = 1802
+    mmTasksRequireStatus = 1803
+    mmTasksRequirePriority = 1804
+    mmTasksRequireAssigned = 1805
+    mmTasksRequireCompDate = 1806
+    mmTasksRequireCompReason = 1807
+    mmTasksRequireCompBy = 1808
+    mmTasksDefaultCompBy = 1809
+    mmTasksDefaultCompDate = 1810
+    mmTasksRequireStartDate = 1811
+    mmTasksNoPastCompDate = 1812
+    mmTasksNoModCompDate = 1813
+    mmTasksNoModCompUser = 1814
+    mmTasksSkipClaimEdits = 1815    ' xpe-857
+    mmTasksRequireFollowDt = 1816   'xpe-163
+    mmTasksRequireExpirationDt = 1817   'xpe-163
+    mmTasksRequireSubGrp1 = 1818    'xpe-1663
+    mmTasksRequireSubGrp2 = 1819    'xpe-1663
+
+    'Charts
+    mmChartUDSHomelessStatusRequired = 1901 'xpe-99
+    mmChartUDSMigrantWorkerStatusRequired = 1902 'xpe-99
+    mmChartUDSLanguageBarrierRequired = 1903 'xpe-99
+    mmChartUDSPrimaryMedicalCoverageRequired = 1904 'xpe-99
+    mmClaimsPurchSvcInd = 1905  'xpe-200 workers comp
+    mmClaimsNeverBundleInd = 1906 'xpe-1332
+    mmClaimsDisableDiagBreakInd = 1907  'xpe-1350
+    mmGeneralDispContactPref = 1908  'xpe-1030 - Display Contact Pref
+    mmGeneralReqContactPref = 1909 'xpe-1030 - req contact pref
+    ''' <summary>
+    ''' 1910 is not assigned, and neither is 1914 further down.
+    ''' </summary>
+    mmLockdownReferring = 1911
+    mmAcctSourceBadDebtInd = 1912 ''xpe-1074
+    mmPatPayBadDebtInd = 1913 ''xpe-1074
+    mmPatPayDescInd = 1915
+    mmSlidingFeeInsInd = 1916 ' xpe-1301
+    mmSlidingFeeZeroBalInd = 1917 ' xpe-1301
+    ''' <summary>
+    ''' Chart Defined 1 to 10 are 1917 + n, ending at 1927. Defined 11 to 14 are 2107 + n, so 11
+    ''' is 2118. No single offset covers all fourteen.
+    ''' </summary>
+    mmChartDefined1RequiredInd = 1918
+    mmChartDefined2RequiredInd = 1919
+    mmChartDefined3RequiredInd = 1920
+    mmChartDefined4RequiredInd = 1921
+    mmChartDefined5RequiredInd = 1922
+    mmChartDefined6RequiredInd = 1923
+    mmChartDefined7RequiredInd = 1924
+    mmChartDefined8RequiredInd = 1925
+    mmChartDefined9RequiredInd = 1926
+    mmChartDefined10RequiredInd = 1927
+    mmClaimsMaxDiagsCode = 1928
+    mmChargeRiskAdjDiagInd = 1929
+    mmCaseMgmtEnabled = 1930
+    mmCMAllowPayerEdit = 1931
+    mmAdvisorARDays = 1932
+    mmExludeSSNAllInd = 1933    ' xpe-1741
+    mmDefaultDocuScanAgent = 1934
+    mmReportFirstQtr = 1935
+    mmItemBillSuppressVoidedChargeInd = 1936 ' xpe-1833
+    mmItemBillSuppressTransActivityInd = 1937 ' xpe-1833
+    mmExternalNoShowAppts = 1938 ' xpe-1890
+    mmUseEPMForEMRSchedSourceInd = 1939 ' xpe-1893 Apply standardized EMR name if link has been made
+    mmCopyApptDetailToEncInd = 1940 ' xpe-2160 Copy appointment details to encounter
+    mmOverwriteEPMNarrativeInd = 1941 ' xpe-2161 Overwrite EPM encounter narrative
+    mmFreeTextReasonCodesInd = 1942 'xpe-1881 Enable Free Format Reason Codes
+    mmUseOverrideCloseDateAutoAdjInd = 1943 'xpe-2259 Use Override Closing date for auto adj
+    mmPatPayBudgetInd = 1944     'xpe-125 payment budget
+    mmChartRequireSex = 1945     'xpe-1780 Require Gender, tab = Demograhic
+    mmChargeEntryDefPrevPOS = 1946 'xpe-1545 default POS from previosly entered encounter
+    mmChargeMaxExtAmtInd = 1947
+    mmChargeMaxExtAmt = 1948
+    mmBalAdj = 1949 'xpe-1791 force payment adjustments to balance to zero
+    mmSlidingFeeVerifyOverrideInd = 1950 'xpe-2459 elig verify override
+    mmUseSettledUpStatusInd = 1951 'xpe-1351
+    mmRelatRequireDOBInd = 1952 'xpe-1973
+    mmRelatRequireSexInd = 1953 'xpe-1973
+    mmDispL4SSNOnPLInd = 1954 'xpe-1812
+    mmCheckDupePayerInd = 1955
+    mmChartUDSPublicHousingPriCareRequired = 1956
+    mmChartUDSSchoolBasedHlthCenterRequired = 1957
+    '   Epayment / Credit Card Processing
+    mmETVisa = 1958
+    mmETMasterCard = 1959
+    mmETAmExpress = 1960
+    mmETDiscover = 1961
+    mmETDebit = 1962
+    mmETCheck = 1963
+    mmETSaveHist = 1964
+    mmETMerchantID = 1965 ' Moved to EpmDB.dbo.SlookupList [Xpe-1987], group 1907 
+    mmETRegKeyID = 1966   ' Moved to EpmDB.dbo.SlookupList [Xpe-1987], group 1909 
+
+    ' Add to HospPref - XPE-2316
+    mmChargeDerivePOSEncFacility = 1967  ' POS Default from Facility/Practice (Based on Encounter's Facility)
+
+    ' Patient Liability - XPE-2431
+    mmExternalID = 1968
+    mmEMPIUrl = 1969
+    mmOverrideEntEMPIInd = 1970
+    mmRemoveChargeDiagInd = 1971  ' Disable Diagnosis Removal
+    mmChgAllowAADJAmtOvrInd = 1972 ' 1972 Allow Amount Override
+    mmCaseDefRefFrmAppt = 1973 ' Case Default Referring from Appointment [31229]
+    mmCaseDefPatType = 1974 ' Case Default Patient Type [31230]
+    mmExportStockID = 1975
+    mmBatchGroupings = 1976
+    ' Missed several related to Charts.
+    mmChartUDSRaceRequired = 1977
+    mmChartUDSEthnicityRequired = 1978
+    mmChartUDSTribalAffiliationRequired = 1979
+    mmChartUDSBloodQuantumRequired = 1980
+    mmChartUDSVeteranStatusRequired = 1981
+    mmChartCommunityCodeRequired = 1982
+    'Added mmEnableTaskAutoFlow
+    mmEnableTaskAutoFlow = 1983
+    mmReportPracticeTitleDefault = 1984 'AddReportPracticeTitleDefaultToHospPref 33720
+    mmBehavioralHealthBillingDefaultLibraryID = 1985
+    mmNonCoordinatedSIMLibraryID = 1986
+    mmDeleteRefiledPAQEntry = 1987 'xpe-2583
+    mmRelatRequireAddress = 1988 'xpe-1835
+    mmRelatRequireCity = 1989
+    mmRelatRequireState = 1990
+    mmRelatRequireZip = 1991
+    mmShowSameDayEncsInd = 1992
+    mmCOBBalanceWarningInd = 1993  'xpe-2218
+    mmDisaplyPOP = 1994             ' xpe-2383
+    mmETPartialCredit = 1995        ' xpe-29491
+    mmPatProcActLockedEncInd = 1996 ' xpe-1870 - disable active encounter check
+    mmBillEncDiagsInd = 1997 ' XPE-2617: xpe-1100 billing diags
+    mmForceExistPayerInd = 1998 ' XPE-2461: xpe-1031 force link to existing payer
+
+    'Practice Admin, about xpe-3504
+    mmChartHeadofHouseholdInd = 1999
+    'Practice Admin Preferences Info
+    mmDefNoteEditor = 2001
+    mmSessionSettingInd = 2002
+    mmToolbarCaptionsInd = 2003
+    mmVisitDisplayType = 2004
+    mmToolbarToolTipsInd = 2005
+    mmToolbarBackground = 2006
+    '   System Monitor tab 
+    mmAlertsUMShowContinuousInd = 2007 'Show Continuous Checkbox Default Value
+    'Tickets
+    mmFeeTicketPreviewInd = 2008
+    mmFeeTicketOptionsInd = 2009
+    'Look Up Limits
+    mmApptLookupLimit = 2010
+    mmAcctLookupLimit = 2011
+    mmClmLookupLimit = 2012
+    mmEligLookupLimit = 2013
+    mmPyrLookupLimit = 2014
+    mmPeopLookupLimit = 2015
+    mmVisLookupLimit = 2016
+    mmLetLookupLimit = 2017
+    mmMapiLookupInd = 2018
+    mmWorklogLookupLimit = 2019
+    mmAdvisorLogonInd = 2020
+    mmAdvisorChangePracticeInd = 2021
+    mmTaskForecolor = 2022
+    mmTasksSortCol = 2023
+    mmTasksSortOrder = 2024
+    mmMailDefaultOutlookInd = 2025
+    ' EDMS - Document Editor
+    mmICSQuickIndexID = 2026
+    mmICSUseBarcode = 2027
+    mmICSPreviewImage = 2028
+    mmTasksRefeshWorklogInd = 2029
+    ''' <summary>
+    ''' 2030 is not assigned in this list.
+    ''' </summary>
+    mmWaitLookupLimit = 2031
+    mmShowMyBatches = 2032
+    mmActiveBatchFirst = 2033
+    mmBatchLookupLimit = 2034
+    mmUseWindowsPrinterOnly = 2035
+    mmICSCacheUDDataInd = 2036
+    mmICSCachePatientDataInd = 2037
+    mmICSSuspendAppSyncInd = 2038
+    mmICSDefaultDocType = 2039
+    mmICSDefaultTaskUser = 2040
+    mmICSDefaultTaskGroup = 2041
+    mmICSUseTodayForTaskInd = 2042
+    mmICSDefaultFitTo = 2043
+    mmICSAnnotationFont = 2044
+    mmICSAnnotationColor = 2045
+    mmICSAnnotationFontSize = 2046
+    mmICSAnnotationToolbar1 = 2047
+    mmICSAnnotationToolbar2 = 2048
+    mmICSDisableSignatureWarningInd = 2049
+    mmICSOpenImagesInNewViewerInd = 2050
+    mmICSDefaultEMRTemplate = 2051
+    mmICSDefaultToDoCategory = 2052
+    mmICSAutoPostScanAndFileInd = 2053
+    mmICSEOBRedactNormalInd = 2054
+    mmICSExpandResultsInd = 2055
+    mmICSPrintAnnotationsInd = 2056
+    mmICSPrintNotesInd = 2057
+    mmICSPrintWatermarkInd = 2058
+    mmICSAutoPopulateProvider = 2059
+    mmICSRetainDocTypeOnClear = 2060
+    mmICSPrintPagesIndividually = 2061
+    mmICSPrintPageNotesInd = 2062
+    mmICSPrintWatermarkText = 2063
+    mmICSSingleClickSignature = 2064
+    mmSuspendEPMEMRSync = 2065
+    mmICSDefaultRenderingProvider = 2066
+    mmICSSinglePatientBarcoding = 2067
+    mmICSPadMRNBarcode = 2068
+    mmICSCacheDocumentTypes = 2069
+    ' Worklog
+    mmShowOnlyActiveRclPlans = 2070
+    ' XPE-2141 - Paymentech, Merchant ID (User Specific)
+    ' XPE-2142 - Paymentech, RegKeyID (User Specific)
+    mmUserMerchantID = 2071
+    mmUserRegKeyID = 2072
+    'EDMS - Image Capture
+    mmICSDisableAutoBatchSecure = 2073
+    mmPatLookupCrsrStartAtMRN = 2074     '*34269 EDMS - Search Lookup on patient codes page
+    mmICSDisableAnnotationSave = 2075    ' XPE-903 enable/disable Save Annotations to non-existing image
+    mmEnableBlankDetect = 2076           ' '*36541 blank detect
+    mmBlankThreshhold = 2077           ' '*36541 blank threshhold
+    mmPatLookupCrsrStart = 2078
+    mmDisplayICSClaimImages = 2079 'xpe-1761
+    mmSearchlistRefreshInd = 2080  'Store Refresh Alerts (DAS) Preference
+
+    mmICSSingatureFont = 2081
+    mmICSSignatureColor = 2082
+    mmICSSignatureFontSize = 2083
+
+    ' RECON
+    mmUserPhoneticSearchInd = 2084    ' PBI-3085  Sounds Like
+    mmICSNewSearchOption = 2085
+
+    'Enterprise Preferences
+    mmUserETSwipeMID = 2086
+    mmUserETNonSwipeMID = 2087
+    mmUserETTerminalID = 2088
+    mmUserETStoreID = 2089
+    mmShowCarveOutBatches = 2090
+
+    'PBI 459 - General/Security: Practice ICD Default Category
+    mmICDCategoryInd = 2091
+    mmICDCategory = 2092
+
+    'PBI 2258 assign manager security to the worklog based on the login 
+    mmEnterpriseWorklogManagerInd = 2093
+    mmWorklogSaveSearchCriteria = 2094
+
+    'Audit Common - BC4 '
+    mmACRptMainTitle = 2095
+    mmACShowPracTitle = 2096
+    mmACShowRptType = 2097
+    mmACShowDateTime = 2098
+    mmACShowTargetEncInfo = 2099
+
+    'PBI 80306 - The availablity of the UDS fields are to be controlled by preference (frmPrimaryInsChart)
+    'PBI 359 UDS mapping added
+    mmChartUDSIHSEligibilityRequired = 2101
+    mmChartUDSTribalClassificationRequired = 2102
+    mmChartUDSDecendancyRequired = 2103
+    mmChartUDSFamilyInformationRequired = 2104
+
+    'PBI 468 - Set encounter start time to billable time
+    mmSetEncTSToBillableDatetime = 2105
+    mmAFConfirmInsurance = 2106
+
+    mmPracEMRManualChargeProcessing = 2107
+    mmPracExtManualChargeProcessing = 2108
+
+    'PBI 2004
+    mmChgEntryEncLimit = 2109   ' limit of the encounte that will be displayed in Charge Entry
+    mmRequireEncounterHomelessStatus = 2110 'Requires Encounter Homeless Status
+
+    'BBI 3346
+    mmSlideType = 2111
+
+    'PBI 4677
+    mmReportLrgRptBypassInd = 2112
+    mmReportLrgRptBypassFloor = 2113
+
+    'PBI 562
+    mmChartRequirePDP = 2114
+
+    'PBI 706
+    mmSlideNoSlideMinVal = 2115
+
+    'PBI 7663
+    mmReposHideExpInsInd = 2116
+
+    'BBI-5141
+    mmPayerDefBadDebtTranCd = 2117
+
+    'pbi 1131
+    mmChartDefined11RequiredInd = 2118
+    ''' <summary>
+    ''' This continues the Defined 11 to 14 run from 2118. The earlier run for 1 to 10 ends at
+    ''' 1927.
+    ''' </summary>
+    mmChartDefined12RequiredInd = 2119
+    mmChartDefined13RequiredInd = 2120
+    mmChartDefined14RequiredInd = 2121
+
+    'pbi 1136
+    mmChartEncRequireSexDOB = 2122
+
+    'BBI 7932
+    mmUseERASettledUpStatusInd = 2123
+
+    'pbi 3223
+    mmPhoneticSearchInd = 2124
+
+    ' pbi 82682 CC completion
+    mmCCProcessInd = 2125
+    mmETSwipeMID = 2126
+    mmETNonSwipeMID = 2127
+    mmETTerminalID = 2128
+    mmETStoreID = 2129
+    mmCCVendorID = 2130
+    'Report - Apply Report type security to Invoice Rpt
+    mmReportApplyRptTypeSec = 2131
+
+    ' '*pbi 5302/5303/5304 ICS: Activating Send annotations with image functionality on Commit.
+    mmIcsSendAnnotationsWithImage = 2132
+
+    ' PBI 470: Set in progress status on encounter as default
+    mmDefaultToInProgressStatusInd = 2133
+
+    ' PBI 911: Allow certain suffix and prefixes to be added/updated in Pat Management/Chart tab and enterprise demographics
+    mmAllowSuffixPrefixInd = 2134
+
+    ' PBI-4450 Enable/Disable Convert In-Progress Status
+    mmConvertInProgressInd = 2135
+
+    mmEncounterInProgressInd = 2136
+    mmEncBudgetPlanInProgressInd = 2137
+    mmEncStatementsInProgressInd = 2138
+
+    'PBI 5802 Advisor Enterprise Preference to enable/disable inclusion of patient responsible COBs and training to support other vendors.
+    mmAdvPatientRespCodeInd = 2139
+
+    'PBI 7563 Recurring Rental Engine
+    mmRecRentalBilling = 2140
+    'BBI 9039 Enable Discounts
+    mmAllowChargeEntryDiscountsInd = 2141
+    'BBI 1588 Workflow Update process
+    mmEligRefSubmitSecTerInsInd = 2142
+
+    'PBI 14312
+    mmAllowEHRTriggerOnLockInd = 2143
+
+    'BBI 20034 enable NDC
+    mmDefaultNDCLibrary = 2144
+
+    'PBI 20832 Pending Appropriations         
+    mmIncludePendAppr = 2145
+
+    'PBI 11478 Manually Prev Payer and Print Loc
+    mmReportPrefLocationLimitPromptInd = 2146
+
+    'BBI 25229 Require Service Codes Check
+    mmEligRefServiceCodeValues1 = 2147 'xpe-2091
+    mmEligRefServiceCodeValues2 = 2148
+    mmEligRefServiceCodeValues3 = 2149
+
+    'PBI 22053
+    mmBirthMotherFullNameInd = 2150
+
+    'Pbi 11446
+    mmRedirectToReportServer = 2151
+    mmRedirectToReportServerDays = 2152
+
+    'BBI 33056
+    mmConcurrencyLibId = 2153
+
+    'PBI 23256 ConvertInProgressInd
+    mmDefaultConvertInProgressInd = 2154 'retain default ConvertInProgressInd
+
+    'PBI 31631 set claim mods library
+    mmClaimModsLibId = 2155
+
+    'BBI 39802
+    mmReqFinInfoLinkTab = 2156
+    mmReqEligBnfInfoLinkTab = 2157
+
+    'PBI 35200 / BBI 49011
+    mmEligibilityProfileLibId = 2158
+
+    'PBI 56018
+    mmClaimStatusProfileLibId = 2159
+
+    'BBI 59044 Payment Entry
+    mmReqNumOfPmtToBalanceSubBatch = 2160
+
+    'PBI #15981 Notification Preference
+    mmNotificationPreference = 2161
+    mmDefaultPreference = 2162
+
+    ' BBI 4641 required alternate phone
+    mmChartReqAltphone = 2163
+
+    'BBI 61056 required phone fields
+    mmChartReqCellphone = 2164
+    mmChartReqEmail = 2165
+    mmChartReqSecHmphone = 2166
+
+    'BBI 39762 enable additional provider nm interface
+    mmchgAddtlProviderInd = 2167
+
+    'BBI 48522 prevent bad-debt
+    mmPreventBadDebt = 2168
+
+    'BBI 66620 Allowed Amt Pmt Alloc CI
+    mmCOBAllowedAmtInd = 2169
+
+    'SnD 74800 allow prev payer COB with Billed Amt
+    mmCOBBilledAmtInd = 2170
+
+    'BBI-4851 allow single base unit charge for anesthesia per Encounter
+    mmSingleBaseUnitAnesChargePerEncInd = 2171
+
+    ' WL Manager other Display Columns
+
+    mmWLMgrDisplayFinClass = 7001
+    mmWLMgrDisplayApptDate = 7002
+    mmWLMgrDisplayPayer = 7003
+    mmWLMgrDisplayRendering = 7004
+    mmWLMgrDisplayReferring = 7005
+    mmWLMgrDisplayLocation = 7006
+    mmWLMgrDisplayAcctBal = 7007
+    mmWLMgrDisplayTotEncBal = 7008
+    mmWLMgrDisplayInsBal = 7009
+    mmWLMgrDisplayPatBal = 7010
+    mmWLMgrDisplayCOB1Bal = 7011
+    mmWLMgrDisplayCOB2Bal = 7012
+    mmWLMgrDisplayCOB3Bal = 7013
+
+    '       Appointment Scheduling
+    mmASUpdateMinutes = 3001
+    mmASStartTab = 3002
+    mmASResourcesPerScreen = 3003
+    mmASStartTime = 3004
+    mmASDefResourcesInd = 3005
+    mmASShowCatEventsInd = 3006
+    mmASDefMultiViewID = 3007
+    mmASToolTips = 3008
+    mmASDefApptDate = 3009
+    mmASDefSearchAheadAppts = 3010
+    mmASApptConfInd = 3011
+    mmASDefApptStatus = 3012
+    mmASKeptApptsInd = 3013
+    mmASResourcesFirstInd = 3014
+    mmASDisplayChainsFirst = 3015
+    mmASApptQuickBookInd = 3016
+    mmASCheckedOutApptsInd = 3017
+    mmASPreferredResourcesInd = 3018
+    mmASPreferredEventsInd = 3019
+    mmASEventChainsInd = 3020
+    ''' <summary>
+    ''' Monday through Sunday run 3022 to 3028. 3021 is not assigned, so 3001 + n does not reach
+    ''' these keys. A key computed from DayOfWeek, where Sunday is 0, must shift it: 3022 + ((d
+    ''' + 6) Mod 7), so Sunday gives 3028.
+    ''' </summary>
+    mmASMondayInd = 3022
+    mmASTuesdayInd = 3023
+    mmASWednesdayInd = 3024
+    mmASThursdayInd = 3025
+    mmASFridayInd = 3026
+    mmASSaturdayInd = 3027
+    mmASSundayInd = 3028
+    mmASNoPrefInd = 3029
+    mmASNearestLocation = 3030
+    mmASUseZipSearch = 3031
+    mmDefApptSrchEndDateInterval = 3032
+    mmSuspendApptSearchFromWaitlistInd = 3033
+    mmASDisplayResourceIntervalInMultiView = 3034
+    mmASApptLinkReschedInd = 3035
+    mmASDisplayWorkflowStatusColorInd = 3036
+    mmASDisplayEventColorInd = 3037
+    mmASRefreshApptLookupInd = 3038
+
+    'Appt. Kept, Attended and No Show Preferences for backend processes
+    mmASCheckInApptKept = 5001
+    mmASCheckInCreateVisit = 5002
+    mmASCheckInPrintFeeTicket = 5003
+    mmASCheckInPrintFormLabel = 5004
+    ''' <summary>
+    ''' Each check-out key is the matching check-in key plus 4: 5005 pairs with 5001 and 5008
+    ''' with 5004. 5009 has no check-in counterpart.
+    ''' </summary>
+    mmASCheckOutApptKept = 5005
+    mmASCheckOutCreateVisit = 5006
+    mmASCheckOutPrintFeeTicket = 5007
+    mmASCheckOutPrintFormLabel = 5008
+    mmASCheckOutNewTransaction = 5009
+    'appointment settings from GION-47
+    'PBI 35675
+    mmApptDateInd = 6001
+    mmApptTimeInd = 6002
+    mmApptEventDescInd = 6003
+    mmApptEventDurationInd = 6004
+    mmApptResourcesInd = 6005
+    mmApptDetailsInd = 6006
+    ''' <summary>
+    ''' Appointment user-defined 1 and 2 are 6006 + n. Keys 3 to 8 are 6072 + n, so key 3 is
+    ''' 6075.
+    ''' </summary>
+    mmApptUserDefined1Ind = 6007
+    mmApptUserDefined2Ind = 6008
+    mmApptConfirmedInd = 6009
+    mmApptKeptInd = 6010
+    mmApptRescheduledHistInd = 6011
+    mmApptRenderingPhysInd = 6012
+    mmApptReferringPhysInd = 6013
+    mmApptCreatedByInd = 6014
+    mmApptModifiedByInd = 6015
+
+    ' pbi 38033 Identify Self Pay Patients
+    mmAcctSelfPayBalanceInd = 6016
+    'BBI 45878 Disposition Search
+    mmAuthorizationRequiredInd = 6017
+    mmBadDebtAlertInd = 6018
+
+    'BBI 48717 the Enterprise Eligibilty Patient tab setup
+    mmEligProcessStatusInd = 6019
+    mmEligResponseStatusInd = 6020
+    mmPatBirthDateInd = 6021
+    mmPatAddressInd = 6022
+    mmPatCityInd = 6023
+    mmPatStateInd = 6024
+    mmPatZipInd = 6025
+    mmPatHomePhoneInd = 6026
+    mmPatDayPhoneInd = 6027
+    mmPatAlternatePhoneInd = 6028
+    mmPatDemoClientDef1Ind = 6029
+    mmPatDemoClientDef2Ind = 6030
+    mmPatDemoClientDef3Ind = 6031
+    mmPatDemoClientDef4Ind = 6032
+    mmPatEmailAddressInd = 6033
+    mmPatEmployerInd = 6034
+    mmPatStatusInd = 6035
+    mmMaritalStatusInd = 6036
+    mmPatPrimaryCareProvInd = 6037
+    mmPatPrimaryInsuranceInd = 6038
+    mmPatSecondaryInsuranceInd = 6039
+    mmPatTertiaryInsuranceInd = 6040
+    mmcaseDescriptionInd = 6041
+    ''' <summary>
+    ''' Client-defined 1 to 10 are 6041 + n, giving 6042 to 6051 in one run.
+    ''' </summary>
+    mmPatClientDefined1Ind = 6042
+    mmPatClientDefined2Ind = 6043
+    mmPatClientDefined3Ind = 6044
+    mmPatClientDefined4Ind = 6045
+    mmPatClientDefined5Ind = 6046
+    mmPatClientDefined6Ind = 6047
+    mmPatClientDefined7Ind = 6048
+    mmPatClientDefined8Ind = 6049
+    mmPatClientDefined9Ind = 6050
+    mmPatClientDefined10Ind = 6051
+    mmUdsHomelessStatusInd = 6052
+    mmUdsMigWorkerStatusInd = 6053
+    mmUdsLanguageBarrierInd = 6054
+    mmUdsPrimMedCoverageInd = 6055
+    mmUdsFamilySizeInd = 6056
+    mmUdsIncomeInd = 6057
+    mmUdsFamSizeincVfyDtInd = 6058
+    mmUdsFamSizeincEffDtInd = 6059
+    mmUdsFamSizeincExpDtInd = 6060
+
+    'PBI 55121
+    mmTemplateCategoryInd = 6061
+    mmTemplateLocationInd = 6062
+
+    ' SSR 20111013 WL Manager Display Order from Preference
+    mmPreferenceOrder = 6063
+
+    mmDisplayTooltipDelay = 6064
+
+    ' Missing Chart User Defined from the above list
+    mmPatChartUserDef1Ind = 6065
+    ''' <summary>
+    ''' Chart user-defined indicators 1 to 8 are 6064 + n, giving 6065 to 6072.
+    ''' </summary>
+    mmPatChartUserDef2Ind = 6066
+    mmPatChartUserDef3Ind = 6067
+    mmPatChartUserDef4Ind = 6068
+    mmPatChartUserDef5Ind = 6069
+    mmPatChartUserDef6Ind = 6070
+    mmPatChartUserDef7Ind = 6071
+    mmPatChartUserDef8Ind = 6072
+
+    ' PBI 98796 - Added due to changing of Expandable Demographics Section
+    mmUdsPublicHousingPrimaryCare = 6073
+    mmUdsSchoolBasedHealthCenter = 6074
+
+    'PBI 90876 - Added appointment user defined 3-9
+    mmApptUserDefined3Ind = 6075
+    ''' <summary>
+    ''' This continues mmApptUserDefined1Ind and mmApptUserDefined2Ind from 6075. It is not
+    ''' contiguous with 6008.
+    ''' </summary>
+    mmApptUserDefined4Ind = 6076
+    mmApptUserDefined5Ind = 6077
+    mmApptUserDefined6Ind = 6078
+    mmApptUserDefined7Ind = 6079
+    mmApptUserDefined8Ind = 6080
+
+    'PBI 97498
+    mmUDSIHSEligibilityStatus = 6081
+    mmUDSTribalClassification = 6082
+    mmUDSDecendancy = 6083
+
+    'PBI 102694
+    mmWorkflowStatusInd = 6084
+
+    'BBI-13304 add Copay column to Visit Demographic Tab
+    mmEligRefCopayInd = 6085
+
+    'Patient Portal Enrollment BBI-23702
+    mmPatPortalEnrollStatus = 6086
+
+    'PBI 99817
+    mmApplyTaxByLineInd = 8001
+    ''' <summary>
+    ''' The tax keys start a new 8000 range. It is separate from the 6000 and 7000 ranges above.
+    ''' </summary>
+    mmChgTaxRateInd = 8002
+    mmChgTaxRateLibraryID = 8003
+    mmStTaxExempt = 8004
+    mmStTaxExemptLib = 8005
+
+    'PBI 106818
+    mmRxStatus = 8006
+    mmSumTaxByLine = 8007
+    mmRollUpTax = 8008
+    mmTxtRollUpTax = 8009
+
+End Enum

@@ -1,0 +1,47 @@
+using System;
+using System.Windows.Forms;
+
+
+
+namespace GalraNo.iFX.Utilities.LogViewer.Controls {
+    /// <summary>
+    /// Groups rows by the upper-cased first character of their value.
+    /// </summary>
+    public class OutlookGridAlphabeticGroup : OutlookgGridDefaultGroup {
+        public OutlookGridAlphabeticGroup() : base() {
+        }
+
+        public override string Text {
+            get {
+                // Example: the value "apple" with 3 items shows "Alphabetic: A (3 items)".
+                return string.Format("Alphabetic: {1} ({2})",
+                    column.HeaderText,
+                    Value.ToString(),
+                    itemCount == 1 ? "1 item" : itemCount.ToString() + " items");
+            }
+            set {
+                text = value;
+            }
+        }
+
+        public override object Value {
+            get {
+                return val;
+            }
+            set {
+                // A null value throws, and so does an empty string, through Substring.
+                val = value.ToString().Substring(0, 1).ToUpper();
+            }
+        }
+
+        public override object Clone() {
+            return new OutlookGridAlphabeticGroup() { column = this.column, val = this.val, collapsed = this.collapsed, text = this.text, height = this.height };
+        }
+
+        public override int CompareTo(object obj) {
+            // The argument is reduced to its own upper-cased first character, so a raw value can
+            // be compared against this group.
+            return String.Compare(val.ToString(), obj.ToString().Substring(0, 1).ToUpper());
+        }
+    }
+}

@@ -1,0 +1,18 @@
+namespace ImageGear.Processing
+{
+    using System;
+
+    public class ImGearPreserveBlackInterpolationOptions : ImGearInterpolationOptions
+    {
+        public int Threshold;
+
+        /// <summary>
+        /// The threshold is clamped to the range 0 to 100; assigning the field directly skips the
+        /// clamp.
+        /// </summary>
+        public ImGearPreserveBlackInterpolationOptions(int threshold) : base(ImGearInterpolations.PRESERVE_BLACK)
+        {
+            this.Threshold = Math.Max(0, Math.Min(100, threshold));
+        }
+    }
+}
