@@ -1,0 +1,24 @@
+#!/usr/bin/env bash
+# Builds every project of Enterprise.sln (net48) and runs every test assembly under Mono with the xunit console
+# runner. Ends with one line "N passed, N failed"; exits non-zero when the build or a test fails.
+set -uo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build Enterprise.sln -c Release -m -nologo -v minimal -clp:ErrorsOnly || { echo "build failed"; exit 1; }
+runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+rm -rf TestResults && mkdir -p TestResults
+status=0
+for dll in tests/*/bin/Release/net48/*.Tests.dll; do
+  [ -e "$dll" ] || continue
+  name=$(basename "$dll" .dll)
+  mono "$runner" "$dll" -noshadow -nologo -xml "TestResults/$name.xml" || status=1
+done
+python3 - <<'PY'
+import glob, xml.etree.ElementTree as ET
+p = f = 0
+for x in glob.glob("TestResults/*.xml"):
+    for a in ET.parse(x).getroot().iter("assembly"):
+        p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
+print(f"{p} passed, {f} failed")
+PY
+exit $status
