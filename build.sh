@@ -5,7 +5,8 @@ set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Enterprise.sln -c Release -m -nologo -v minimal -clp:ErrorsOnly || { echo "build failed"; exit 1; }
-runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+runner="${packages%/}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 rm -rf TestResults && mkdir -p TestResults
 status=0
 for dll in tests/*/bin/Release/net48/*.Tests.dll; do
