@@ -9,9 +9,9 @@ packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //'
 runner="${packages%/}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 rm -rf TestResults && mkdir -p TestResults
 status=0
-for dll in tests/*/bin/Release/net48/*.Tests.dll; do
-  [ -e "$dll" ] || continue
-  name=$(basename "$dll" .dll)
+for proj in $(dotnet sln Enterprise.sln list | grep '^tests/' | tr '\\' '/'); do
+  name=$(basename "$proj" | sed 's/\.[cv][sb]proj$//')
+  dll="$(dirname "$proj")/bin/Release/net48/$name.dll"
   mono "$runner" "$dll" -noshadow -nologo -xml "TestResults/$name.xml" || status=1
 done
 python3 - <<'PY'

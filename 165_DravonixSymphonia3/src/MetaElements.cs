@@ -518,14 +518,14 @@ namespace Dravonix.Symphonia3
 			/// <returns>Validation Error Setting</returns>
 			internal IMVValidationErrorSetting GetValidationErrorSettingForErrorNumber(ErrorCode errNum)
 			{
-				// Only numbers within MIN_ERROR..MAX_ERROR are searched. A number inside that
+				// Only numbers within MinErrorCode..MaxErrorCode are searched. A number inside that
 				// range that has no stored setting throws ArgumentException after the search.
-				if (errNum < ErrorCode.MIN_ERROR)
+				if (errNum < ErrorCode.MinErrorCode)
 				{
 					throw new System.ArgumentOutOfRangeException ("errNum", errNum, "Specified error number " + errNum + " is too low");
 				}
 
-				if (errNum > ErrorCode.MAX_ERROR)
+				if (errNum > ErrorCode.MaxErrorCode)
 				{
 					throw new System.ArgumentOutOfRangeException ("errNum", errNum, "Specified error number " + errNum + " is too high");
 				}
@@ -1323,7 +1323,7 @@ namespace Dravonix.Symphonia3
 			{
 				for (int i = 0; i < m_arrFields.Length; i++)
 				{
-					if (FieldDefn.FieldType.Normal == m_arrFields[i].fieldType)
+					if (FieldDefn.FieldType.Basic == m_arrFields[i].fieldType)
 					{
 						if (FieldDefn.DataType.QuotedString == m_arrFields[i].dataType ||
 						   (FieldDefn.DataType.Custom == m_arrFields[i].dataType && FieldDefn.DataType.QuotedString == m_arrFields[i].primitiveType.BaseType) ||

@@ -90,6 +90,18 @@ namespace Dravonix.Symphonia3
 		/// FIRST and LAST bound the range 0 to 19 and alias Segment and Group. Values 15 and 16
 		/// have no member, so a loop from FIRST to LAST also visits two unnamed values.
 		/// </summary>
-		LAST		= 19
+		LAST		= 19,
+		/// <summary>
+		/// Last separator whose value can be read or set (the data separators Segment to User5).
+		/// </summary>
+		Data		= User5,
+		/// <summary>
+		/// Carriage-return separator, the highest value of the definition's separator types.
+		/// </summary>
+		_RET		= 21,
+		/// <summary>
+		/// Number of separator slots, one per definition separator type.
+		/// </summary>
+		MAX_SEPARATOR	= 22
 	};
 }

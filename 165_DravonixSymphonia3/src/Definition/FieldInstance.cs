@@ -31,7 +31,7 @@ namespace Dravonix.Symphonia3.Definition
 				// A leading '#' on a numeric default marks a counter, e.g. "#5" counts with the
 				// default "5", and "#0#S" counts segments starting from "0".
 				if (this.defaultValue.Length != 0 && this.defaultValue[0] == '#' &&
-					(fieldType == FieldDefn.DataType.Long || fieldType == FieldDefn.DataType.Integer || fieldType == FieldDefn.DataType.HipaaLong))
+					(fieldType == FieldDefn.DataType.Long || fieldType == FieldDefn.DataType.Short || fieldType == FieldDefn.DataType.HipaaLong))
 				{
 					this.flags |= FieldInstancesControl.DataFlags.CountItem;
 					this.defaultValue = this.defaultValue.Substring(1);
@@ -83,7 +83,7 @@ namespace Dravonix.Symphonia3.Definition
 				formatter = formatter.Substring(1); 			
 				// Primitive types ordered before Long in the enum get a sectioned number
 				// formatter; this depends on the enum's declared order.
-				if (FieldDefn.FieldType.Primitive == field.fieldType && FieldDefn.DataType.Long > field.dataType)
+				if (FieldDefn.FieldType.Basic == field.fieldType && FieldDefn.DataType.Long > field.dataType)
 					this.formatter = new SectionedNumberFormatter(formatter);
 				else if (field.fieldType == FieldDefn.FieldType.Composite || field.dataType == FieldDefn.DataType.String || 
 					field.dataType == FieldDefn.DataType.QuotedString)
@@ -153,7 +153,7 @@ namespace Dravonix.Symphonia3.Definition
 			return false;		
 		}
 
-		public bool getFormatter(IntList indexes, int it/*ignored*/, out Dravonix.Symphonia3.IFormatter formatter)
+		public bool getFormatter(IntList indexes, int it/*ignored*/, out Dravonix.Symphonia3.Definition.IFormatter formatter)
 		{
 			if ((flags&FieldInstancesControl.DataFlags.Formatter) != 0)
 			{

@@ -4,7 +4,7 @@ using System.Text.RegularExpressions;
 using Regex = System.Text.RegularExpressions.Regex;
 using Capture = System.Text.RegularExpressions.Capture;
 
-using Dravonix.Symphonia3.SyntaxRules;
+using Dravonix.Symphonia3.Definition.SyntaxRules;
 using Dravonix.Symphonia3.Parser;
 using Dravonix.Symphonia3.DynamicData;
 using Dravonix.Symphonia3.Exceptions;

@@ -47,6 +47,12 @@ namespace Dravonix.Symphonia3.Definition
 
 			NumSeparators
 			,
+			// Other names the code uses for the bounds and for the carriage-return separator.
+			FIRST = Segment,
+			LAST = Group,
+			RET = CRLF,
+			Count = NumSeparators
+			,
 		};
 
 		#endregion // Enums
@@ -366,6 +372,12 @@ namespace Dravonix.Symphonia3.Definition
 			Terminator = 1 << 6,
 			Multiple = Initiator | Separator | Terminator,
 			Changes = 1 << 7,
+			// Separator roles the definition marks: element and sub-element separators have a fixed
+			// value; a separator marked Interactive or Partial ends a composite without carrying data.
+			Element = Fixed,
+			SubElement = Fixed,
+			Interactive = 1 << 8,
+			Partial = 1 << 9,
 		}
 
 		#endregion // Member Enums

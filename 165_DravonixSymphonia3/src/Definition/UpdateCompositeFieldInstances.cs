@@ -43,7 +43,7 @@ namespace Dravonix.Symphonia3.Definition
 					path.AddTail(inst.index);
 					// A normal field is a leaf, so its settings are stored under the full path
 					// right away.
-					if (cur.getField(inst.index).fieldType == FieldType.Normal)
+					if (cur.getField(inst.index).fieldType == FieldDefn.FieldType.Basic)
 					{
 						field.Instances.addFieldInstance(path,
 							inst.flags, inst.defaultValue,

@@ -219,9 +219,9 @@ namespace Dravonix.Symphonia3.MessageComponents
 						fieldBaseData.meta.SetHidden(Hidden);
 						fieldBaseData.meta.SetChoiceGroup(false);
 						fieldBaseData.meta.SetDataType(fieldMeta.DataType);
-						if (FieldDefn.FieldType.ComplexVariable == FieldDefn.fieldType)
+						if (FieldDefn.DataType.Variable == FieldDefn.dataType)
 						{
-							IMVElement copyMeta = ((MVFieldImpl)fieldMeta.MetaElement).GetDuplicate();
+							MVFieldImpl copyMeta = ((MVFieldImpl)fieldMeta.MetaElement).GetDuplicate();
 							((MVFieldImpl)copyMeta).InitVariableField(VariableFieldInfo);
 							fieldBaseData.meta.SetMetaElement(copyMeta);
 						}
@@ -344,7 +344,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 		/// where it stands relative to the other
 		/// subelements</param>
 		internal CompositeImpl(MessageDefn messageDefn, FieldDefn fieldDefn, SeparatorList separators, SeparatorDefn.SeparatorType parentSeparator,
-			InternalElement parentElement, int index, VariableFieldImplInfo varFldInfo) : 
+			InternalElement parentElement, int index, VariableFieldImplInfo varFldInfo = null) : 
 		base(parentElement, index, fieldDefn, varFldInfo)
 		{
 			m_separators = separators;

@@ -81,7 +81,7 @@ namespace Dravonix.Symphonia3.MessageComponents
                 // An explicitly null field writes the Null separator text in place of a value.
                 sField = separators.GetValue(SeparatorDefn.SeparatorType.Null);
             }
-            else if (IsEmpty && (CountType == FieldCountType.None) && !FieldDefn.HasValidationEquation && !bUseRawValues)
+            else if (IsEmpty && (CountType == CountingTypes.None) && !FieldDefn.HasValidationEquation && !bUseRawValues)
             {
                 // A mandatory empty field first tries the message type tag; the default value is
                 // used only if no tag comes back.
@@ -99,7 +99,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 					// padding can follow.
 					if (sDefaultValue.Length > 0)
 					{
-                        DataType type = DataType;
+                        FieldDefn.DataType type = DataType;
                         if (separators.NeedsEncoding(sDefaultValue, type))
                             sField = separators.ConvertDefaultToActual(EncodeValue(separators, sDefaultValue));
                         else
@@ -108,7 +108,7 @@ namespace Dravonix.Symphonia3.MessageComponents
                 }
             }            
 			else if (bExclusions || ( (m_value != null) && !FieldDefn.isBinary && (((string)m_value).Length > 0) ||
-                    ( (CountType != FieldCountType.None) || ( (m_value != null) && FieldDefn.isBinary && (((byte[])m_value).Length > 0)))
+                    ( (CountType != CountingTypes.None) || ( (m_value != null) && FieldDefn.isBinary && (((byte[])m_value).Length > 0)))
                     || (segment.SegmentDefn.NCPDPSegment && segment.SegmentDefn.IsFieldNCPDPCounter(segmentDescendantIndex))))
 			{
 				// Binary data is turned into text with the encoding named by DataType before any
@@ -129,7 +129,7 @@ namespace Dravonix.Symphonia3.MessageComponents
                     // written.
                     if (bUseRawValues || GetMinimizeChanges())
                     {
-                        if (!MessageSetDefn.warehouse.ForceCountUpdate || (CountType == FieldCountType.None))
+                        if (!MessageSetDefn.warehouse.ForceCountUpdate || (CountType == CountingTypes.None))
                         {
                             sField = EncodeValue(separators, RawValue);
                             goto OutputDone;
@@ -137,7 +137,7 @@ namespace Dravonix.Symphonia3.MessageComponents
                     }
 
 					string str = Value;
-                    DataType dType = DataType;
+                    FieldDefn.DataType dType = DataType;
                     if (separators.NeedsEncoding(str, dType) && FieldDefn.dataType != FieldDefn.DataType.Binary)
                         sField = EncodeValue(separators, str);
                     else

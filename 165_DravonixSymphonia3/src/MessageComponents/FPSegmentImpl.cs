@@ -524,7 +524,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 
 			// Are there un-necessary separators at the end of the segment? If reportUnecessarySepErrors:YES and there are extra separators at the end of the segment, then add an error to the queue
 			if (!bNoExtraSepsSinceLastField
-				&& m_separators.GetValidErrSettingErrType(ErrorCode.UnnecessarySeparatorsFoundAtEndOfSegmentError) != ErrorType.Disabled)
+				&& m_separators.GetValidErrSettingErrType(ErrorCode.UnnecessarySeparatorsFoundAtEndOfSegmentError) != ErrorSeverity.Ignore)
 			{
 				errorPosition.Path = errorPosition.NumericalPath = "";
 				inputErrors.AddError (this, 

@@ -14,7 +14,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 	internal sealed class FieldImpl : FieldImplBase
 	{
 		internal FieldImpl(MessageDefn messageDefn, FieldDefn fieldDefn, SeparatorDefn.SeparatorType parentSeparator,
-			InternalElement parentElement, int index, VariableFieldImplInfo varFldInfo)
+			InternalElement parentElement, int index, VariableFieldImplInfo varFldInfo = null)
 			: base(messageDefn, fieldDefn, parentSeparator, parentElement, index, varFldInfo)
 		{
 		}
@@ -58,7 +58,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 			{
 				value = separators.GetValue(SeparatorDefn.SeparatorType.Null);
 			}
-			else if (IsEmpty && CountType == SpecialVFieldCount.None && !bIsValEquation
+			else if (IsEmpty && CountType == CountingTypes.None && !bIsValEquation
 				&& !bUseRawValues)
 			{
 				if (required)
@@ -94,7 +94,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 			}
 			else if (bIsValEquation || (((m_value != null) && (!FieldDefn.isBinary)
 				&& (((string)m_value).Length > 0))
-				|| ((CountType != SpecialVFieldCount.None)
+				|| ((CountType != CountingTypes.None)
 					|| ((m_value != null && FieldDefn.isBinary && ((byte[])m_value).Length != 0)
 						|| ((segment.SegmentDefn.NCPDPSegment
 							&& segment.SegmentDefn.IsFieldNCPDPCounter(segmentDescendantIndex)))))))
@@ -114,7 +114,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 				}
 				else
 				{
-					if(bUseRawValues && (!this.MessageSetDefn.warehouse.ForceCountUpdate || CountType == SpecialVFieldCount.None))
+					if(bUseRawValues && (!this.MessageSetDefn.warehouse.ForceCountUpdate || CountType == CountingTypes.None))
 					{
 						value = separators.EncodeValue(RawValue, this.DataType);
 					}

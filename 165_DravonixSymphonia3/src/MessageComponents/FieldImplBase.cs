@@ -4,6 +4,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
     using System.Runtime.Serialization;
     using System.Security.Permissions;
     using System.Text;
+    using IFormatter = Dravonix.Symphonia3.Definition.IFormatter;
 
 
     using Dravonix.Symphonia3.Definition;
@@ -1249,7 +1250,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
             BooleanExpression condition = Condition;
 
             ErrorSeverity severity = separators.GetValidErrSettingErrType(ErrorCode.SituationalRuleError);
-            if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || reportWarnings != false)) {
+            if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || reportWarnings != false)) {
                 if(condition != null) {
                     bool conditionMet = false;
                     if (condition.evaluate(this)) {
@@ -1284,7 +1285,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
             ErrorSeverity severity = separators.GetValidErrSettingErrType(
                 ErrorCode.FieldDoesNotMatchAdvancedValidationRuleRegExp);
 
-            if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || reportWarnings != false)) {
+            if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || reportWarnings != false)) {
                 if (advancedValidation != null) {
                     errorPosition.Path = Path;
                     errorPosition.NumericalPath = NumericalPath;
@@ -1365,7 +1366,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                         // Start boolean - Validate Field too short error
                         ErrorSeverity severity = separators.GetValidErrSettingErrType(
                           ErrorCode.FieldTooShortError);
-                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                           bReportWarnings != false)) {
                             errorPosition.Path = Path;
                             errorPosition.NumericalPath = NumericalPath;
@@ -1384,7 +1385,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                         // Start boolean - Field too long truncated
                         ErrorSeverity severity = separators.GetValidErrSettingErrType(
                           ErrorCode.FieldTooLongTruncatedError);
-                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                           bReportWarnings != false)) {
                             errorPosition.Path = Path;
                             errorPosition.NumericalPath = NumericalPath;
@@ -1396,7 +1397,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                     else {
                         // Start boolean - Validate Field too long error
                         ErrorSeverity severity = separators.GetValidErrSettingErrType(ErrorCode.FieldTooLongError);
-                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                           bReportWarnings != false)) {
                             errorPosition.Path = Path;
                             errorPosition.NumericalPath = NumericalPath;
@@ -1452,7 +1453,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                 if (!bIsTypeField) {
                     ErrorSeverity severity = separators.GetValidErrSettingErrType(
                       ErrorCode.RequiredFieldMissingError);
-                    if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                    if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                       bReportWarnings != false)) {
                         errorPosition.Path = Path;
                         errorPosition.NumericalPath = NumericalPath;
@@ -1491,7 +1492,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                 if (oldValue != null && oldValue.Length > 0 && (nNewCount != nOldValue)) {
                     ErrorSeverity severity = separators.GetValidErrSettingErrType(
                       ErrorCode.FieldCountMatchError);
-                    if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                    if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                       bReportWarnings != false)) {
                         /////////////// This is a pretty serious error
                         /////////////// in that it violates user expectations
@@ -1532,7 +1533,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                 if (oldValue != null && oldValue.Length > 0 && nNewCount != nNewCount2) {
                     ErrorSeverity severity = separators.GetValidErrSettingErrType(
                       ErrorCode.SpecifiedNumberOfRepeatsDoesNotMatchActualNumberOfRepeatsError);
-                    if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                    if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                       bReportWarnings != false)) {
                         errorPosition.Path = Path;
                         errorPosition.NumericalPath = NumericalPath;
@@ -1559,7 +1560,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                 //comparing boolean - Is it a required field in a message 
                 if (set != null && set.Length == 0 && Required) {
                     ErrorSeverity severity = separators.GetValidErrSettingErrType(ErrorCode.RequiredFieldMissingError);
-                    if (ErrorSeverity.IGNORE != severity && 
+                    if (ErrorSeverity.Ignore != severity && 
                       (ErrorSeverity.Warning != severity || bReportWarnings != false)) {
                         errorPosition.Path = Path;
                         errorPosition.NumericalPath = NumericalPath;
@@ -1578,7 +1579,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                             if (!sValue.Equals(sActualValue)) {
                                 ErrorSeverity severity = separators.GetValidErrSettingErrType(
                                   ErrorCode.ValidationEquationMatchError);
-                                if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                                if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                                   bReportWarnings != false)) {
                                     errorPosition.Path = Path;
                                     errorPosition.NumericalPath = NumericalPath;
@@ -1598,7 +1599,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                             if (nFieldVal != nDefaultVal) {
                                 ErrorSeverity severity = separators.GetValidErrSettingErrType(
                                   ErrorCode.ValidationEquationMatchError);
-                                if (ErrorSeverity.IGNORE != severity && 
+                                if (ErrorSeverity.Ignore != severity && 
                                   (ErrorSeverity.Warning != severity || bReportWarnings != false)) {
                                     errorPosition.Path = Path;
                                     errorPosition.NumericalPath = NumericalPath;
@@ -1620,7 +1621,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                             if (nFieldVal != nDefaultVal) {
                                 ErrorSeverity severity = separators.GetValidErrSettingErrType(
                                   ErrorCode.ValidationEquationMatchError);
-                                if (ErrorSeverity.IGNORE != severity && 
+                                if (ErrorSeverity.Ignore != severity && 
                                   (ErrorSeverity.Warning != severity || bReportWarnings != false)) {
                                     errorPosition.Path = Path;
                                     errorPosition.NumericalPath = NumericalPath;
@@ -1641,7 +1642,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                             if (dFieldVal != dDefaultVal) {
                                 ErrorSeverity severity = separators.GetValidErrSettingErrType(
                                   ErrorCode.ValidationEquationMatchError);
-                                if (ErrorSeverity.IGNORE != severity && 
+                                if (ErrorSeverity.Ignore != severity && 
                                   (ErrorSeverity.Warning != severity || bReportWarnings != false)) {
                                     errorPosition.Path = Path;
                                     errorPosition.NumericalPath = NumericalPath;
@@ -1657,7 +1658,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                     catch (FormatException) {
                         ErrorSeverity severity = separators.GetValidErrSettingErrType(
                           ErrorCode.InvalidCharInFieldError);
-                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                           bReportWarnings != false)) {
                             errorPosition.Path = Path;
                             errorPosition.NumericalPath = NumericalPath;
@@ -1681,7 +1682,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                 if (Formatter != null && !Formatter.IsValid(sValue)) {
                     // do validation error,
                     ErrorSeverity severity = separators.GetValidErrSettingErrType(ErrorCode.FieldValueMatchError);
-                    if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                    if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                       bReportWarnings != false)) {
                         errorPosition.Path = Path;
                         errorPosition.NumericalPath = NumericalPath;
@@ -1705,7 +1706,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                 if (Hidden) {
                     ErrorSeverity severity = separators.GetValidErrSettingErrType(
                       ErrorCode.HiddenFieldUsedError);
-                    if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                    if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                       bReportWarnings != false)) {
                         errorPosition.Path = Path;
                         errorPosition.NumericalPath = NumericalPath;
@@ -1724,7 +1725,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                 if (!isValid) {
                     ErrorSeverity severity = separators.GetValidErrSettingErrType(
                       ErrorCode.FieldValueNotInVTableError);
-                    if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                    if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                       bReportWarnings != false)) {
                         errorPosition.Path = Path;
                         errorPosition.NumericalPath = NumericalPath;
@@ -1756,7 +1757,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 
                                 ErrorSeverity severity = separators.GetValidErrSettingErrType(
                                     ErrorCode.InvalidPlusBeforeNumberError);
-                                if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                                if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                                     bReportWarnings != false)) {
                                     errorPosition.Path = Path;
                                     errorPosition.NumericalPath = NumericalPath;
@@ -1788,7 +1789,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 
                                     ErrorSeverity severity = separators.GetValidErrSettingErrType(
                                         ErrorCode.TooManyLeadingZerosError);
-                                    if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                                    if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                                       bReportWarnings != false)) {
                                         errorPosition.Path = Path;
                                         errorPosition.NumericalPath = NumericalPath;
@@ -1806,7 +1807,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                         // Start boolean, Invalid Character In Field -- NumberFormatException
 
                         ErrorSeverity severity = separators.GetValidErrSettingErrType(ErrorCode.InvalidCharInFieldError);
-                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                           bReportWarnings != false)) {
                             errorPosition.Path = Path;
                             errorPosition.NumericalPath = NumericalPath;
@@ -1819,7 +1820,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                         // Start boolean, Invalid Character In Field -- NumberFormatException
 
                         ErrorSeverity severity = separators.GetValidErrSettingErrType(ErrorCode.InvalidCharInFieldError);
-                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                           bReportWarnings != false)) {
                             errorPosition.Path = Path;
                             errorPosition.NumericalPath = NumericalPath;
@@ -1860,7 +1861,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 
                             ErrorSeverity severity = separators.GetValidErrSettingErrType(
                                 ErrorCode.InvalidPlusBeforeNumberError);
-                            if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                            if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                                 bReportWarnings != false)) {
                                 errorPosition.Path = Path;
                                 errorPosition.NumericalPath = NumericalPath;
@@ -1889,7 +1890,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 
                                     ErrorSeverity severity = separators.GetValidErrSettingErrType(
                                         ErrorCode.TooManyLeadingZerosError);
-                                    if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                                    if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                                       bReportWarnings != false)) {
                                         errorPosition.Path = Path;
                                         errorPosition.NumericalPath = NumericalPath;
@@ -1921,7 +1922,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                                         ErrorSeverity severity = 
                                             separators.GetValidErrSettingErrType(
                                             ErrorCode.DecimalPointFoundAfterIntegerError);
-                                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                                           bReportWarnings != false)) {
                                             errorPosition.Path = Path;
                                             errorPosition.NumericalPath = NumericalPath;
@@ -1937,7 +1938,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                                         ErrorSeverity severity = 
                                             separators.GetValidErrSettingErrType(
                                                 ErrorCode.TrailingZerosFoundAfterDecimalPointError);
-                                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                                           bReportWarnings != false)) {
                                             errorPosition.Path = Path;
                                             errorPosition.NumericalPath = NumericalPath;
@@ -1958,7 +1959,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                         // Start boolean, Invalid Character In Field -- NumberFormatException
 
                         ErrorSeverity severity = separators.GetValidErrSettingErrType(ErrorCode.InvalidCharInFieldError);
-                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                           bReportWarnings != false)) {
                             errorPosition.Path = Path;
                             errorPosition.NumericalPath = NumericalPath;
@@ -1971,7 +1972,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
                         // Start boolean, Invalid Character In Field -- NumberFormatException
 
                         ErrorSeverity severity = separators.GetValidErrSettingErrType(ErrorCode.InvalidCharInFieldError);
-                        if (ErrorSeverity.IGNORE != severity && (ErrorSeverity.Warning != severity || 
+                        if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || 
                           bReportWarnings != false)) {
                             errorPosition.Path = Path;
                             errorPosition.NumericalPath = NumericalPath;

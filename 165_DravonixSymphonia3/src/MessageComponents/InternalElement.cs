@@ -334,7 +334,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 
         public sealed override String ToString()
         {
-            if (NodeType == ElementNodeType.Field)
+            if (NodeType == ElementNodeType.Primitive)
                 return Value;
             return GetEncodedValue ();
         }
@@ -598,14 +598,14 @@ namespace Dravonix.Symphonia3.MessageComponents
         /// </summary>
         public ErrorSeverity GetErrorSeverity(ErrorCode err)
         {
-            // The valid codes run from SEP_INSTALLING_SEGMENT to ERR_NO_UNIQUE_VALUE_FOR_FIELD,
+            // The valid codes run from MinErrorCode to MaxErrorCode,
             // inclusive, so the ErrorCode enum must keep that range contiguous.
-            if ((int)err < (int)ErrorCode.SEP_INSTALLING_SEGMENT)
+            if ((int)err < (int)ErrorCode.MinErrorCode)
             {
                 throw new ArgumentOutOfRangeException("err", err, @"Specified error number " + (int)err +
                     " is too low");
             }
-            if ((int)err > (int)ErrorCode.ERR_NO_UNIQUE_VALUE_FOR_FIELD)
+            if ((int)err > (int)ErrorCode.MaxErrorCode)
             {
                 throw new ArgumentOutOfRangeException("err", err, @"Specified error number " + (int)err +
                     " is too high");
@@ -627,12 +627,12 @@ namespace Dravonix.Symphonia3.MessageComponents
         /// </summary>
         public void SetErrorSeverity(ErrorCode err, ErrorSeverity errType)
         {
-            if ((int)err < (int)ErrorCode.SEP_INSTALLING_SEGMENT)
+            if ((int)err < (int)ErrorCode.MinErrorCode)
             {
                 throw new ArgumentOutOfRangeException("err", err, @"Specified error number " + (int)err +
                     " is too low");
             }
-            if ((int)err > (int)ErrorCode.ERR_NO_UNIQUE_VALUE_FOR_FIELD)
+            if ((int)err > (int)ErrorCode.MaxErrorCode)
             {
                 throw new ArgumentOutOfRangeException("err", err, @"Specified error number " + (int)err +
                     " is too high");

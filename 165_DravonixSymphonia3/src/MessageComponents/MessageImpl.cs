@@ -643,7 +643,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 				ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(pValidErr.ErrorNumber);
 				// Severity Invalid disables an error code. Warnings are dropped unless
 				// reportWarnings is set.
-				if (ErrorSeverity.Invalid == errorSeverity || (ErrorSeverity.Warning == errorSeverity && reportWarnings == false)) {
+				if (ErrorSeverity.Ignore == errorSeverity || (ErrorSeverity.Warning == errorSeverity && reportWarnings == false)) {
 					continue;
 				}
 				errs.Add(pValidErr);
@@ -680,7 +680,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 							error = ErrorCode.RequiredGroupMissingError;
 						}
 						ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(error);
-						if (ErrorSeverity.Invalid == errorSeverity || (ErrorSeverity.Warning == errorSeverity && reportWarnings == false)) {
+						if (ErrorSeverity.Ignore == errorSeverity || (ErrorSeverity.Warning == errorSeverity && reportWarnings == false)) {
 							continue;
 						}
 						errs.Add(new ValidationError(strPath + messageDefn.items[i].name, theErrorMsg, error, errorSeverity));
@@ -696,7 +696,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 						InternalElement ieTest = GetElementAtInternal(i);
 						if (messageDefn.items[i].m_situationalRule.evaluate(ieTest)) {
 							ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(ErrorCode.RequiredSituationalRuleError);
-							if (errorSeverity != ErrorSeverity.Invalid && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
+							if (errorSeverity != ErrorSeverity.Ignore && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
 								errs.Add(new ValidationError(ieTest.Path, "Required According to Situational Rule", ErrorCode.RequiredSituationalRuleError, errorSeverity));
 							}
 						}
@@ -1304,7 +1304,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 							}
 							//unknown segment
 							ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(ErrorCode.UnknownSegmentError);
-							if (errorSeverity != ErrorSeverity.Invalid && (errorSeverity != ErrorSeverity.Warning || reportWarnings))
+							if (errorSeverity != ErrorSeverity.Ignore && (errorSeverity != ErrorSeverity.Warning || reportWarnings))
 							{
 								inputErrors.AddError(this, new ValidationError(last_elem != null ? last_elem.Path : "Segment [" + seg_entry.count + "]" + seg_entry.wire, "Unknown segment, ignored", ErrorCode.UnknownSegmentError, seg_entry.count, "", errorSeverity, "", - 1));
 							}
@@ -1417,7 +1417,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 							iError = ErrorCode.UnexpectedSegmentError;
 						}
 						ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(iError);
-						 if (errorSeverity != ErrorSeverity.Invalid && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
+						 if (errorSeverity != ErrorSeverity.Ignore && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
 							StringBuilder s = new StringBuilder();
 							s.Append("Segment \"");
 							s.Append(seg_entry.segment.Name);
@@ -1595,7 +1595,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 						strError = "Failed to parse embedded " + ((SegmentImplBase)((QueueEntry)seglist[segiter]).segment).MessageDefn.name + " message";
 					}
 					ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(ErrorCode.EmbeddedMessageParseError);
-					if (errorSeverity != ErrorSeverity.Invalid && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
+					if (errorSeverity != ErrorSeverity.Ignore && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
 						inputErrors.AddError(this, new ValidationError("", strError,ErrorCode.EmbeddedMessageParseError, errorSeverity));
 					}
 					//skip the rest of the embedded message, until the end of the message
@@ -1626,7 +1626,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 				}
 				else if (temp is Generic.GenericMessageImpl) {
 					ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(ErrorCode.UnknownEmbeddedMessageError);
-					 if (errorSeverity != ErrorSeverity.Invalid && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
+					 if (errorSeverity != ErrorSeverity.Ignore && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
 						string message = "Unknown embedded message found";
 						string messageName = temp.Name;
 						if (messageName.Length != 0) {
@@ -1648,7 +1648,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 				if (!h_elem.AttachSegment((SegmentImplBase)pe.segment.segment, locations.Back, inputErrors)) {
 					ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(ErrorCode.UnexpectedSegmentError);
 					// This check allows warning severity even when reportWarnings is false.
-					if (errorSeverity != ErrorSeverity.Invalid || reportWarnings) {
+					if (errorSeverity != ErrorSeverity.Ignore || reportWarnings) {
 						inputErrors.AddError(this, new ValidationError(h_elem.Path, "Segment " + pe.segment.segment.Name + ": Unexpected segment", ErrorCode.UnexpectedSegmentError, segiter, "", errorSeverity, "", -1));
 					}
 					
@@ -1859,7 +1859,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 				if (qe.segment==null) {
 					//unknown segment
 					ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(ErrorCode.UnknownSegmentError);
-					if (errorSeverity != ErrorSeverity.Invalid && (errorSeverity != ErrorSeverity.Warning || reportWarnings))
+					if (errorSeverity != ErrorSeverity.Ignore && (errorSeverity != ErrorSeverity.Warning || reportWarnings))
 					{
 						inputErrors.AddError(this, new ValidationError(last_elem != null ? last_elem.Path : "", "Segment [" + ((QueueEntry)seglist[segiter]).count + "] " + ((QueueEntry)seglist[segiter]).wire + ": Unknown segment, ignored", ErrorCode.UnknownSegmentError, ((QueueEntry)seglist[segiter]).count, "", errorSeverity, "", -1));
 					}
@@ -2050,7 +2050,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 			// Still no candidates: the segment is reported and set aside, and the caller skips it.
 			if (nodemap.Count == 0) {
 				ErrorSeverity errorSeverity = Separators.GetValidErrSettingErrType(ErrorCode.UnexpectedSegmentError);
-				if (errorSeverity != ErrorSeverity.Invalid && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
+				if (errorSeverity != ErrorSeverity.Ignore && (errorSeverity != ErrorSeverity.Warning || reportWarnings)) {
 					inputErrors.AddError(this, new ValidationError(last_elem != null? last_elem.Path : "", "Segment " + entry.segment.Name + ": Unexpected segment", ErrorCode.UnexpectedSegmentError, entry.count, "", errorSeverity, "", -1));
 				}
 				if (last_elem == null) {

@@ -4,7 +4,7 @@ using System.Text;
 using Dravonix.Utils;
 using Dravonix.Symphonia3.Parser;
 using Dravonix.Symphonia3.Definition;
-using Dravonix.Symphonia3.Definition.SeparatorDefn;
+using static Dravonix.Symphonia3.Definition.SeparatorDefn;
 using Dravonix.Symphonia3.MessageComponents.Generic;
 namespace Dravonix.Symphonia3.MessageComponents {
 
@@ -757,7 +757,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 							
 						
 							} else if (defArray[j].items.Length > 0 && 
-												defArray[j].items[0].type == ItemDefn.Types.Segment && 
+												defArray[j].items[0].type == Dravonix.Symphonia3.MetaElements.MessageItemType.Segment && 
 												((QueueEntry) seglist[segiter]).segment is SegmentImplBase &&
 												defArray[j].items[0].required && 
 												defArray[j].items[0].segment != ((SegmentImplBase) ((QueueEntry) seglist[segiter]).segment).SegmentDefn) {

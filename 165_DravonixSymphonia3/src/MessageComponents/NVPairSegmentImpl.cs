@@ -135,7 +135,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 						ErrorSeverity severity = Separators.GetValidErrSettingErrType(ErrorCode.FieldNotFoundInNVPairSegment);
 						// An error is recorded unless its severity is Off, or it is a Warning and
 						// warnings are not being reported.
-						if (ErrorSeverity.Off != severity && (ErrorSeverity.Warning != severity || reportWarnings != false))
+						if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || reportWarnings != false))
 						{
 							errorPosition.Path = Path;
 							// Name/value fields have no fixed numeric position, so the numerical
@@ -158,7 +158,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 				{
 					// This means no field name provided.
 					ErrorSeverity severity = Separators.GetValidErrSettingErrType(ErrorCode.NoFieldNameProvidedInNVPairSegment);
-					if (ErrorSeverity.Off != severity && (ErrorSeverity.Warning != severity || reportWarnings != false))
+					if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || reportWarnings != false))
 					{
 						errorPosition.Path = Path;
 						errorPosition.NumericalPath = "";
@@ -187,7 +187,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 					{
 						// This means it is not a field found in this segment; report and issue.
 						ErrorSeverity severity = Separators.GetValidErrSettingErrType(ErrorCode.FieldNotFoundInNVPairSegment);
-						if (ErrorSeverity.Off != severity && (ErrorSeverity.Warning != severity || reportWarnings != false))
+						if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || reportWarnings != false))
 						{
 							errorPosition.Path = Path;
 							errorPosition.NumericalPath = "";
@@ -229,7 +229,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 					{
 						// This means it is not a field found in this segment; report and issue.
 						ErrorSeverity severity = Separators.GetValidErrSettingErrType(ErrorCode.FieldNotFoundInNVPairSegment);
-						if (ErrorSeverity.Off != severity && (ErrorSeverity.Warning != severity || reportWarnings != false))
+						if (ErrorSeverity.Ignore != severity && (ErrorSeverity.Warning != severity || reportWarnings != false))
 						{
 							errorPosition.Path = Path;
 							errorPosition.NumericalPath = "";

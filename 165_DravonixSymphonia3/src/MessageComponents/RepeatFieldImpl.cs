@@ -240,7 +240,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 		}
 
 		internal RepeatFieldImpl(MessageDefn messageDefn, FieldDefn fieldDefn, SeparatorList separators, 
-			SeparatorDefn.SeparatorType parentSeparator, InternalElement parentElement, int index, VariableFieldImplInfo varFldInfo)
+			SeparatorDefn.SeparatorType parentSeparator, InternalElement parentElement, int index, VariableFieldImplInfo varFldInfo = null)
 			: base(parentElement, index, fieldDefn, varFldInfo)
 		{
 			m_separators = separators;

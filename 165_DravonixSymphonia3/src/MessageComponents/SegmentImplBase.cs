@@ -13,11 +13,11 @@ using Dravonix.Symphonia3.Parser;
 using Dravonix.Symphonia3.Serialization;
 using Dravonix.Utils;
 
-using SeparatorType = Dravonix.Symphonia3.Definition.SeparatorDefn.SeparatorType;
-using SeparatorUsage = Dravonix.Symphonia3.Definition.SeparatorDefn.SeparatorUsage;
-
 namespace Dravonix.Symphonia3.MessageComponents
 {
+    using SeparatorType = Dravonix.Symphonia3.Definition.SeparatorDefn.SeparatorType;
+    using SeparatorUsage = Dravonix.Symphonia3.Definition.SeparatorDefn.SeparatorUsage;
+
     [Serializable]
     internal abstract class SegmentImplBase: SegmentElement, IFieldContainer, IElementContainer, ISerializable
     {
@@ -1233,7 +1233,7 @@ namespace Dravonix.Symphonia3.MessageComponents
             {
                 IMessageElement elem = GetElementAtSegment(fieldDefn.variableField.TypeFieldIndex);
                 varFldInfo = new VariableFieldImplInfo(fieldDefn.variableField);
-                return varFldInfo.DetermineFieldType(((elem.NodeType == ElementNodeType.Immediate) ? elem.Value : elem.GetEncodedValue()), this.SegmentDefn.MessageSet);
+                return varFldInfo.DetermineFieldType(((elem.NodeType == ElementNodeType.Primitive) ? elem.Value : elem.GetEncodedValue()), this.SegmentDefn.MessageSet);
             }
             else
             {
@@ -1314,7 +1314,7 @@ namespace Dravonix.Symphonia3.MessageComponents
                     if ((this.m_segmentDefn.getField(typeFieldIndex).maxRepeat == 1)
                         || (repeatIndex == -1))
                     {
-                        string value = messageElements[varFieldIndex].NodeType == ElementNodeType.Immediate
+                        string value = messageElements[varFieldIndex].NodeType == ElementNodeType.Primitive
                             ? messageElements[varFieldIndex].Value : messageElements[varFieldIndex].GetEncodedValue();
                         // Clearing the slot first makes GetElementAt build a fresh element of the
                         // new type.
@@ -1322,7 +1322,7 @@ namespace Dravonix.Symphonia3.MessageComponents
                         if (value.Length > 0)
                         {
                             IMessageElement elem = this.GetElementAt(varFieldIndex);
-                            if (elem.NodeType == ElementNodeType.Immediate)
+                            if (elem.NodeType == ElementNodeType.Primitive)
                             {
                                 elem.Value = value;
                             }
@@ -1485,7 +1485,7 @@ namespace Dravonix.Symphonia3.MessageComponents
                     // When no separator is CRLF-replaced, the segment separator is also accepted
                     // as a plain "\r\n". If any separator is replaced, only the literal segment
                     // separator is skipped.
-                    if (m_separators.CrlfReplaceSeparator != SeparatorType.Unused) {
+                    if (m_separators.CrlfReplaceSeparator != SeparatorType.NotSpecified) {
                         if (stream.SkipOverString(segSeparator))
                             res.bSegmentSeparator = true;
                     }

@@ -74,7 +74,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 			seplist = new SepList();
 			fixedstack = new Stack();
 			veSettingList = new VESettingList();
-			parserNode = new ParserStreamNode((char) 0, ParserStreamNode.NodeType.Token, 0);
+			parserNode = new ParserStreamNode((char) 0, (int)ParserStreamNode.NodeType.Token, 0);
 			flatwire = new StringBuilder();
 			sepstackmodifier = new SepStackModifier(this, sepstack);
 		}
@@ -130,7 +130,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 			if (sepstacktop == SeparatorDefn.SeparatorType.String)
 				return (string) sepvalue.Peek();
 			
-			return separators[(int) sepstacktop].Value;
+			return separators[sepstacktop].Value;
 		}
 		
 		internal string Flatwire
@@ -207,7 +207,7 @@ namespace Dravonix.Symphonia3.MessageComponents
             bAnyUnprocessedSeparators = false;
             msgSet = messageSetDefn;
             if (msgSet.ignoreExtraComponents)
-                ignoreTree = new ParserStreamNode((char)0, ParserStreamNode.NodeType.Token, 0);
+                ignoreTree = new ParserStreamNode((char)0, (int)ParserStreamNode.NodeType.Token, 0);
             for (SeparatorDefn.SeparatorType i = SeparatorDefn.SeparatorType.Segment; (int)i < MaxNumSeparators; i++)
             {
                 this.separators[i] = new SeparatorImpl(messageSetDefn.separators[(int)i]);
@@ -227,7 +227,7 @@ namespace Dravonix.Symphonia3.MessageComponents
             parentSeparators = sep.parentSeparators;
             msgSet = sep.msgSet;
             if (msgSet.ignoreExtraComponents)
-                ignoreTree = new ParserStreamNode((char)0, ParserStreamNode.NodeType.Token, 0);
+                ignoreTree = new ParserStreamNode((char)0, (int)ParserStreamNode.NodeType.Token, 0);
 
             for (SeparatorDefn.SeparatorType i = SeparatorDefn.SeparatorType.Segment; (int)i < MaxNumSeparators; i++)
             {
@@ -429,7 +429,7 @@ namespace Dravonix.Symphonia3.MessageComponents
             // scratch.
             bAnyUnprocessedSeparators = true;
             if (msgSet.ignoreExtraComponents)
-                ignoreTree = new ParserStreamNode((char)0, ParserStreamNode.NodeType.Token, 0);
+                ignoreTree = new ParserStreamNode((char)0, (int)ParserStreamNode.NodeType.Token, 0);
 
             SetIfAnyUnprocessedSeparators();
 
@@ -1686,7 +1686,7 @@ namespace Dravonix.Symphonia3.MessageComponents
             seplist.Clear();
         }
 
-        internal string GetToFirstSeparator(IParserStream stream, int maxLength, bool bDecodeValues, bool bIgnoreExtraComponents, out SeparatorDefn.SeparatorType eSep, PrimitiveType pType)
+        internal string GetToFirstSeparator(IParserStream stream, int maxLength, bool bDecodeValues, bool bIgnoreExtraComponents, out SeparatorDefn.SeparatorType eSep, PrimitiveType pType = null)
         {
             if (regenerateTree)
                 GenerateTree();
@@ -2108,7 +2108,7 @@ namespace Dravonix.Symphonia3.MessageComponents
             }
         }
 
-        internal string GetToFirstSeparatorForQuotedString(IParserStream stream, int maxLength, bool bDecodeValues, bool bIgnoreExtraComponents, out SeparatorDefn.SeparatorType eSep, PrimitiveType pType)
+        internal string GetToFirstSeparatorForQuotedString(IParserStream stream, int maxLength, bool bDecodeValues, bool bIgnoreExtraComponents, out SeparatorDefn.SeparatorType eSep, PrimitiveType pType = null)
         {
             if (regenerateTree)
                 GenerateTree();

@@ -1,4 +1,4 @@
-using Dravonix.Symphonia3.Definition.AdvancedValidation;
+using static Dravonix.Symphonia3.Definition.AdvancedValidation;
 
 namespace Dravonix.Symphonia3.MetaElements
 {

@@ -7,7 +7,7 @@ namespace Dravonix.Symphonia3.MetaElements
     /// <summary>
     /// See interface
     /// </summary>
-    internal sealed class MVExclusiveSyntaxRuleImpl : IMVExclusiveSyntaxRule
+    internal sealed class MVExclusiveSyntaxRuleImpl : IMVExclusiveSyntaxRule, IMVFieldCollection
     {
         internal MVExclusiveSyntaxRuleImpl(
 			MVSyntaxRuleCollection syntaxRules,

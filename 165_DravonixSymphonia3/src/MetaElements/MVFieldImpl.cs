@@ -289,7 +289,7 @@ namespace Dravonix.Symphonia3.MetaElements
 												// types go on to the data type mapping below.
 												if( VariableTypeField.Composite==((VariableFieldImplInfo)this.m_varField).CurrentFieldType ) throw new InvalidOperationException( "Variable field is currently a composite" );
 												if( VariableTypeField.Array==((VariableFieldImplInfo)this.m_varField).CurrentFieldType ) return DataType.Array;
-                    DataType dt;
+                    FieldDefn.DataType dt;
 												if( VariableTypeField.Custom==((VariableFieldImplInfo)this.m_varField).CurrentFieldType ) dt = ((VariableFieldImplInfo)m_varField).PrimitiveType.BaseType;
                     else dt = ((VariableFieldImplInfo)m_varField).BasicType;
                     // Messy cast - we'll see what results...

@@ -8,7 +8,7 @@ namespace Dravonix.Symphonia3.MetaElements
 	/// <summary >
 	/// Summary description for MVRequiredSyntaxRuleImpl.
 	/// </summary >
-	internal sealed class MVRequiredSyntaxRuleImpl : IMVRequiredSyntaxRule
+	internal sealed class MVRequiredSyntaxRuleImpl : IMVRequiredSyntaxRule, IMVFieldCollection
 	{
 		private IMVField[] m_ArrFields;
 		private MVFieldCollection m_fieldCollection;

@@ -55,7 +55,7 @@ namespace Dravonix.Symphonia3.MetaElements {
 			for( ;sep <= SeparatorDefn.SeparatorType.LAST; sep++ ) {
 				// The destination slot is index plus the enum value, so this assumes FIRST is zero
 				// and the values are contiguous.
-				array.SetValue( msgSet.GetSeparator( sep ), index + (int) sep );
+				array.SetValue( msgSet.GetSeparator( (SeparatorType) sep ), index + (int) sep );
 			}
 		}
 
@@ -78,7 +78,7 @@ namespace Dravonix.Symphonia3.MetaElements {
 
 			SeparatorDefn.SeparatorType sep = SeparatorDefn.SeparatorType.FIRST;
 			for( ;sep <= SeparatorDefn.SeparatorType.LAST; sep++ ) {
-				array[index + (int) sep] = msgSet.GetSeparator( sep );
+				array[index + (int) sep] = msgSet.GetSeparator( (SeparatorType) sep );
 			}
 		}
 
@@ -102,14 +102,14 @@ namespace Dravonix.Symphonia3.MetaElements {
 		}
 
 		/// <summary>Finds the requested separator</summary>
-		public IMVSeparator this[ SeparatorDefn.SeparatorType sep ] {
+		public IMVSeparator this[ SeparatorType sep ] {
 			get {
 				// Values outside FIRST..LAST are rejected because the enum may be cast from any
 				// integer.
-				if( sep < SeparatorDefn.SeparatorType.FIRST ) {
+				if( sep < SeparatorType.FIRST ) {
 					throw new System.ArgumentException( "Specified separator is invalid", "sep" );
 				}
-				if( sep > SeparatorDefn.SeparatorType.LAST ) {
+				if( sep > SeparatorType.LAST ) {
 					throw new System.ArgumentException( "Specified separator is invalid", "sep" );
 				}
 				return msgSet.GetSeparator( sep );
@@ -144,7 +144,7 @@ namespace Dravonix.Symphonia3.MetaElements {
 					if( sep > SeparatorDefn.SeparatorType.LAST ) {
 						throw new System.InvalidOperationException( "Enumerator is after last element - call Reset()" );
 					}
-					return msgSet.GetSeparator( sep );
+					return msgSet.GetSeparator( (SeparatorType) sep );
 				}
 			}
 

@@ -137,14 +137,14 @@ namespace Dravonix.Symphonia3.MetaElements
 		{
 			get
 			{
-				// Only codes within the enum span from ConformanceError_DataElementMissing to
-				// ConformanceError_ExtraMessageSpecified are accepted; codes on either side throw.
-				if (errorNumber < ErrorCode.ConformanceError_DataElementMissing)
+				// Only codes within the enum span from MinErrorCode to
+				// MaxErrorCode are accepted; codes on either side throw.
+				if (errorNumber < ErrorCode.MinErrorCode)
 				{
 					throw new ArgumentException("errorNumber", "Specified separator is invalid");
 				}
 
-				if (errorNumber > ErrorCode.ConformanceError_ExtraMessageSpecified)
+				if (errorNumber > ErrorCode.MaxErrorCode)
 				{
 					throw new ArgumentException("errorNumber", "Specified separator is invalid");
 				}
@@ -165,26 +165,26 @@ namespace Dravonix.Symphonia3.MetaElements
 				this.msgSet = msgSet;
 				// Starts one code before the first so that the first MoveNext lands on the first
 				// valid code.
-				this.code = ErrorCode.ConformanceError_DataElementMissing - 1;
+				this.code = ErrorCode.MinErrorCode - 1;
 			}
 
 			private ErrorCode code;
 
 			public void Reset()
 			{
-				code = ErrorCode.ConformanceError_DataElementMissing - 1;
+				code = ErrorCode.MinErrorCode - 1;
 			}
 
 			public object Current
 			{
 				get
 				{
-					if (code < ErrorCode.ConformanceError_DataElementMissing)
+					if (code < ErrorCode.MinErrorCode)
 					{
 						throw new InvalidOperationException("Enumerator is before first element - call MoveNext()");
 					}
 
-					if (code > ErrorCode.ConformanceError_ExtraMessageSpecified)
+					if (code > ErrorCode.MaxErrorCode)
 					{
 						throw new InvalidOperationException("Enumerator is after last element - call Reset()");
 					}
@@ -197,7 +197,7 @@ namespace Dravonix.Symphonia3.MetaElements
 			{
 				// Keeps incrementing past the end, so once it returns false, Current throws until
 				// Reset is called.
-				return ((++code) <= ErrorCode.ConformanceError_ExtraMessageSpecified);
+				return ((++code) <= ErrorCode.MaxErrorCode);
 			}
 		}
 	}

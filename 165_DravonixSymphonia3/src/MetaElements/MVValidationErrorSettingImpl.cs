@@ -45,9 +45,9 @@ namespace Dravonix.Symphonia3.MetaElements
 			get { return vErrorDefn.ErrorSeverity; }
 			set
 			{
-				// Accepted severities are the enum range from Error to Off inclusive; anything
+				// Accepted severities are the enum range from Error to Warning inclusive; anything
 				// outside throws ArgumentException and leaves the setting unchanged.
-				if (value < ErrorSeverity.Error || value > ErrorSeverity.Off)
+				if (value < ErrorSeverity.Error || value > ErrorSeverity.Warning)
 				{
 					throw new ArgumentException("Invalid error severity");
 				}

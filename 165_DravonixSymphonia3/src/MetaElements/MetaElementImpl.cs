@@ -87,7 +87,7 @@ namespace Dravonix.Symphonia3.MetaElements
 	/// Exposes a paired rule's fields by position in the rule, resolving each one lazily through
 	/// the owning rule collection.
 	/// </summary>
-	sealed class MVPairedSyntaxRuleImpl : IMVPairedSyntaxRule
+	sealed class MVPairedSyntaxRuleImpl : IMVPairedSyntaxRule, IMVFieldCollection
 	{
 		public SyntaxRuleType Type
 		{
@@ -157,7 +157,7 @@ namespace Dravonix.Symphonia3.MetaElements
 		#endregion
 	}
 
-	sealed class MVConditionalSyntaxRuleImpl : IMVConditionalSyntaxRule
+	sealed class MVConditionalSyntaxRuleImpl : IMVConditionalSyntaxRule, IMVFieldCollection
 	{
 		public SyntaxRuleType Type
 		{

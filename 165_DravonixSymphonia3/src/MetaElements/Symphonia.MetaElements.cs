@@ -382,7 +382,7 @@ namespace Dravonix.Symphonia3.MetaElements
 	//
 	// </DEFINITION>
 	//=======================================================
-	internal sealed class MVSegmentImpl : IMVSegment
+	internal sealed class MVSegmentImpl : IMVSegment, IMVFieldCollection, IMVMatchListCollection
 	{
 		//=================================================================
 		// <MEMBER name="m_msgSet">
@@ -757,7 +757,7 @@ namespace Dravonix.Symphonia3.MetaElements
 
 				// Primitive fields get no child rules, and neither does any field when the item
 				// has no rules.
-				if (m_msgItem.SyntaxRules == null || field.fieldType == FieldType.Primitive)
+				if (m_msgItem.SyntaxRules == null || field.fieldType == FieldDefn.FieldType.Basic)
 				{
 					return new MVFieldImpl (m_msgSet, field, m_msgItem.instances, indicies, this, null);
 				}

@@ -15,6 +15,9 @@ namespace Dravonix.Symphonia3.Parser {
 
 		/// <summary>Used internally by the symphonia parse algorithm</summary>
 		internal bool bGarbageFound;
+
+		/// <summary>Used internally by the symphonia parse algorithm: the separator a read stopped at</summary>
+		internal Dravonix.Symphonia3.Definition.SeparatorDefn.SeparatorType separatorType;
 		
 		/// <summary>Constructor</summary>
 		internal ParseResult() {

@@ -30,10 +30,10 @@ namespace Dravonix.Symphonia3.Static
 					IMessageElement childElem = elem[index];
 					// Component nodes become fields; every other node type becomes a nested
 					// composite.
-					if (childElem.NodeType == NodeType.Component)
-						component = new GenericField(childElem, rootMessage);
+					if (childElem.NodeType == ElementNodeType.Primitive)
+						component = new GenericField(childElem, (Message)rootMessage);
 					else
-						component = new GenericComposite(childElem, rootMessage);
+						component = new GenericComposite(childElem, (Message)rootMessage);
 
 					items[index] = component;
 				}

@@ -46,7 +46,7 @@ namespace Dravonix.Symphonia3.Static {
 				// same instance while the cache survives.
 				if( val == null ) {
 					IMessageElement elem = this.elem[ index ];
-					val = new GenericSegment( elem, rootMessage );
+					val = new GenericSegment( elem, (Message)rootMessage );
 					items_arr[ index ] = val;
 				}
 				return val;
@@ -56,7 +56,7 @@ namespace Dravonix.Symphonia3.Static {
 		/// <summary>Gets a string representation the specified unknown segment</summary>
 		public override IMessageComponent GetUnknownSegment( int index ) {
 			// Unknown segments are never cached; each call returns a new wrapper.
-			return new GenericSegment( this.elem.GetUnknownSegment( index ), rootMessage );
+			return new GenericSegment( this.elem.GetUnknownSegment( index ), (Message)rootMessage );
 		}
 	}
 } // namespace Dravonix.Symphonia3.Static

@@ -4,7 +4,7 @@ using System.Collections;
 using Dravonix.Symphonia3.MessageComponents;
 using Dravonix.Symphonia3.MetaElements;
 using Dravonix.Symphonia3.Parser;
-using Dravonix.Symphonia3.Utils;
+using Dravonix.Utils;
 using Dravonix.FixIt;
 
 namespace Dravonix.Symphonia3.Definition.SyntaxRules

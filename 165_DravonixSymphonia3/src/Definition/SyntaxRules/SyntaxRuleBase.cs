@@ -2,7 +2,7 @@ using System;
 using Dravonix.Symphonia3.MessageComponents;
 using Dravonix.Symphonia3.MetaElements;
 using Dravonix.Symphonia3.Parser;
-using Dravonix.Symphonia3.Utils;
+using Dravonix.Utils;
 using Dravonix.FixIt;
 using System.Collections;
 

@@ -318,7 +318,7 @@ namespace Dravonix.Symphonia3.MessageComponents.Generic
 					if(((newEntry.wire!=null)&&(newEntry.wire.Length>0)) || (-1 != newEntry.messageSet))
 					{
 						ErrorSeverity eSeverity = Separators.GetValidErrSettingErrType(ErrorCode.UnknownSegmentError);
-						if((ErrorSeverity.Report == eSeverity) || ((ErrorSeverity.Warning == eSeverity) && (bRetItem)))
+						if((ErrorSeverity.Error == eSeverity) || ((ErrorSeverity.Warning == eSeverity) && (bRetItem)))
 						{
 							inputErrors.AddError(this,
 								new ValidationError( (segments.Count>0) ? ((InternalElement)segments[segments.Count-1]).Path : ("Segment [" + newEntry.count + "] " + newEntry.wire),
@@ -735,7 +735,7 @@ namespace Dravonix.Symphonia3.MessageComponents.Generic
 					// Severity comes from this message's settings rather than from the error
 					// itself. Errors at the ignore level are dropped.
 					ErrorSeverity sev = m_separators.GetValidErrSettingErrType(err.ErrorNumber);
-					if((ErrorSeverity.Report==sev) ||
+					if((ErrorSeverity.Error==sev) ||
 						((ErrorSeverity.Warning==sev)&&(reportWarnings)))
 					{
 						// An error raised on a child gets the child's path put in front of the
