@@ -14,7 +14,7 @@ namespace FXIMG50GLib
     [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(38)))]
     [System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None)]
     [System.Runtime.InteropServices.ComSourceInterfacesAttribute("FXIMG50GLib._DFximg50gEvents\0\0")]
-    public class FXImageClass : _DFximg50g, FXImage, _DFximg50gEvents_Event
+    public partial class FXImageClass : _DFximg50g, FXImage, _DFximg50gEvents_Event
     {
         
         /// <summary>

@@ -13,7 +13,7 @@ namespace VERGENCECONTEXTORLib
 	[ClassInterface(ClassInterfaceType.None)]
 	[Guid("D5C9CC98-5FDB-11D3-8727-0060B0B5E137")]
 	[ComSourceInterfaces("VERGENCECONTEXTORLib._IContextChangesSink\0VERGENCECONTEXTORLib.IContextChangesSink\0\0")]
-	public class ContextorClass : IContextor, Contextor, _IContextChangesSink_Event, IContextParticipant, IResponseContextChange, IResponseDialogAccessor, IContextChangesSink_Event
+	public partial class ContextorClass : IContextor, Contextor, _IContextChangesSink_Event, IContextParticipant, IResponseContextChange, IResponseDialogAccessor, IContextChangesSink_Event
 	{
 		/// <summary>
 		/// Joins the context session. Omitted optional arguments are sent as an empty passcode,

@@ -319,7 +319,7 @@ namespace VERGENCECONTEXTORLib
 
 		public void Dispose()
 		{
-			Finalize();
+			ReleaseEventSinks();
 			GC.SuppressFinalize(this);
 		}
 	}

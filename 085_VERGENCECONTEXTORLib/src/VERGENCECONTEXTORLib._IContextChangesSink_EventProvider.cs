@@ -324,7 +324,7 @@ namespace VERGENCECONTEXTORLib
 
 		public void Dispose()
 		{
-			Finalize();
+			ReleaseEventSinks();
 			GC.SuppressFinalize(this);
 		}
 	}

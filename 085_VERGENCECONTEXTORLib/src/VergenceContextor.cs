@@ -335,7 +335,7 @@ namespace VERGENCECONTEXTORLib {
         "\0")]
     [TypeLibTypeAttribute(TypeLibTypeFlags.FCanCreate)]
     [ClassInterfaceAttribute(ClassInterfaceType.None)]
-    public class ContextorControlClass : IContextor, ContextorControl, _IContextChangesSink_Event, IResponseDialogAccessor, IResponseContextChange, IContextChangesSink_Event {
+    public partial class ContextorControlClass : IContextor, ContextorControl, _IContextChangesSink_Event, IResponseDialogAccessor, IResponseContextChange, IContextChangesSink_Event {
         
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         [DispId(1)]

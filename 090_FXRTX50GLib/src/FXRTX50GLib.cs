@@ -11,7 +11,7 @@ namespace FXRTX50GLib
     [global::System.Runtime.InteropServices.GuidAttribute("479F4826-E7F1-11D0-901E-0020AF7543C2")]
     [global::System.Runtime.InteropServices.TypeLibTypeAttribute((short)(38))]
     [global::System.Runtime.InteropServices.ClassInterfaceAttribute(global::System.Runtime.InteropServices.ClassInterfaceType.None)]
-    public class FXRtextClass : FXRTX50GLib._DFxrtx50g, FXRtext, FXRTX50GLib._DFxrtx50gEvents_Event
+    public partial class FXRtextClass : FXRTX50GLib._DFxrtx50g, FXRtext, FXRTX50GLib._DFxrtx50gEvents_Event
     {
         
         // Methods and properties implementing the interface

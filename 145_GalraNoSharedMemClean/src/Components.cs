@@ -21,6 +21,19 @@ namespace GalraNo.Shared.MemClean {
         }
 
         /// <summary>
+        /// Returns the name of the private field as the running framework spells it: Mono's
+        /// EventHandlerList and its nodes name them with a leading underscore (_head, _next, _key,
+        /// _handler).
+        /// </summary>
+        private static string FieldName(object target, string name, MemberTypes type) {
+            const BindingFlags flags = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance;
+            if (type == MemberTypes.Field && target.GetType().GetField(name, flags) == null && target.GetType().GetField("_" + name, flags) != null) {
+                return "_" + name;
+            }
+            return name;
+        }
+
+        /// <summary>
         /// Gets the value from the specified FieldInfo object.
         /// </summary>
         /// <param name="target">The target object the field belongs to.</param>
@@ -34,6 +47,7 @@ namespace GalraNo.Shared.MemClean {
             }
             // Reads internal framework state by name, such as the linked list nodes inside an
             // EventHandlerList, which has no public enumerator.
+            name = FieldName(target, name, type);
             return target.GetType().InvokeMember(name, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance | (type == MemberTypes.Property ? BindingFlags.GetProperty : BindingFlags.GetField), null, target, null);
         }
 
@@ -48,6 +62,7 @@ namespace GalraNo.Shared.MemClean {
             if (type != MemberTypes.Property && type != MemberTypes.Field) {
                 throw new InvalidOperationException("SetValue can only retreive values for Properties or Fields.");
             }
+            name = FieldName(target, name, type);
             // The single value is wrapped in an argument array as InvokeMember expects for
             // setters.
             target.GetType().InvokeMember(name, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance | (type == MemberTypes.Property ? BindingFlags.SetProperty : BindingFlags.SetField), null, target, new object[] { value });

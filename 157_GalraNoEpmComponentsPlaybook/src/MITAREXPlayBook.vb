@@ -5,7 +5,6 @@ Imports System.Windows.Forms
 ''' These GUIDs identify the class, its interface and its events to COM clients, and must match the
 ''' constants below.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("C23094C0-2368-440E-BD82-914395801B6B")>
 <Microsoft.VisualBasic.ComClass("C23094C0-2368-440E-BD82-914395801B6B", "7CF856EF-7CB2-4183-BF0F-067390396F08", "23CE85E5-9F82-410C-B972-D5C8E7D14600")>
 Public Class MITAREXPlayBook
     Public Const ClassId As String = "C23094C0-2368-440E-BD82-914395801B6B"
@@ -127,7 +126,7 @@ Public Class MITAREXPlayBook
 
         ' When MMForms has not been set, every window in Application.OpenForms is used as a
         ' receiver, so a caller can set MMForms to limit which windows get messages.
-        If mcolForms = Nothing Then
+        If mcolForms Is Nothing Then
             mcolForms = Application.OpenForms
         End If
         ' An upper bound of -1 means no extra values were passed.
@@ -258,7 +257,7 @@ Public Class MITAREXPlayBook
         iIndex = 0
         ' Matching is by type name only, so every registered object of the caller's type is queued
         ' for removal, whatever its Tag.
-        For iRemove = mcolRegdObjects.Count To 1 Step -1
+        For iRemove = 1 To mcolRegdObjects.Count
             If TypeName(mcolRegdObjects.Item(iRemove)) = TypeName(objObject) Then
                 alRemove.Add(iRemove)
             End If

@@ -204,9 +204,9 @@ namespace BIOAUTHLib
 
         public void Dispose()
         {
-            // Finalize releases any remaining subscriptions. SuppressFinalize then stops the
+            // ReleaseEventSinks releases any remaining subscriptions. SuppressFinalize then stops the
             // runtime from running it a second time.
-            Finalize();
+            ReleaseEventSinks();
             GC.SuppressFinalize(this);
         }
     }
@@ -220,7 +220,7 @@ namespace BIOAUTHLib
     [ComSourceInterfaces("BIOAUTHLib._DBioAuthEvents\0\0")]
     [Guid("CC3ED0DE-1E77-4C47-8343-193EF28BF270")]
     [ClassInterface(ClassInterfaceType.None)]
-    public class BioAuthClass : _DBioAuth, BioAuth, _DBioAuthEvents_Event
+    public partial class BioAuthClass : _DBioAuth, BioAuth, _DBioAuthEvents_Event
     {
         /// <summary>
         /// PreserveSig means the int result is handed to the caller as is and is not turned into an

@@ -9,7 +9,7 @@ namespace FXSHP50GLib
 	/// control's type library exactly.
 	/// </summary>
 	[ComImport, ComSourceInterfaces("FXSHP50GLib._DFxshp50gEvents\0\0"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl), Guid("43D45806-ED84-11D0-901E-0020AF7543C2")]
-	public class FXShapeClass : _DFxshp50g, FXShape, _DFxshp50gEvents_Event
+	public partial class FXShapeClass : _DFxshp50g, FXShape, _DFxshp50gEvents_Event
 	{
 		[DispId(-550)]
 		[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]

@@ -14,7 +14,7 @@ namespace H5ocxLib{
 	/// the next line.
 	/// </summary>
 	[ComImport, TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed), ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("H5ocxLib._DHighEditEvents\0\0"), Guid("ADB3ECE0-1873-11D0-99B4-00550076453D")]
-	public class HighEditProClass : _DHighEdit, HighEditPro, _DHighEditEvents_Event
+	public partial class HighEditProClass : _DHighEdit, HighEditPro, _DHighEditEvents_Event
 	{
 		/// <summary>
 		/// Every member below is extern with InternalCall, so none has a managed body and the

@@ -3016,7 +3016,7 @@ internal sealed partial class _DHighEditEvents_EventProvider : _DHighEditEvents_
     /// </summary>
     public void Dispose()
     {
-        this.Finalize();
+        this.ReleaseEventSinks();
         // Suppressing finalization after the explicit call keeps the finalizer from running a
         // second time for this instance.
         System.GC.SuppressFinalize(this);

@@ -1,0 +1,211 @@
+using System;
+using System.Globalization;
+using System.Text.RegularExpressions;
+
+namespace GalraNo.Core
+{
+    /// <summary>
+    /// A loosely typed value (from a database column, an agent option or an XML node) read as the type the
+    /// caller needs. GetX throws when the value does not convert; GetXSafe gives the type's default instead.
+    /// Indicators are "Y"/"N" columns.
+    /// </summary>
+    [Serializable]
+    public class NGValue
+    {
+        private static readonly Regex s_Hl7Date = new Regex(@"^(\d{4})(\d{2})?(\d{2})?(\d{2})?(\d{2})?(\d{2})?(?:\.?(\d{1,4}))?([+-]\d{4})?$");
+
+        public NGValue()
+        {
+        }
+
+        public NGValue(object value)
+        {
+            Value = value is NGValue ? ((NGValue)value).Value : value;
+        }
+
+        public object Value { get; set; }
+
+        public bool IsNull
+        {
+            get { return Value == null || Value is DBNull; }
+        }
+
+        public bool IsNullOrEmpty
+        {
+            get { return IsNull || Value.ToString().Length == 0; }
+        }
+
+        public bool IsGUID
+        {
+            get { Guid g; return !IsNull && (Value is Guid || Guid.TryParse(Value.ToString().Trim(), out g)); }
+        }
+
+        public override string ToString()
+        {
+            return IsNull ? string.Empty : Convert.ToString(Value, CultureInfo.CurrentCulture);
+        }
+
+        public string ToString(string format)
+        {
+            if (IsNull)
+                return string.Empty;
+            IFormattable f = Value as IFormattable;
+            return f != null ? f.ToString(format, CultureInfo.CurrentCulture) : Value.ToString();
+        }
+
+        public string GetString()
+        {
+            return ToString();
+        }
+
+        /// <summary>The text, or null when there is no value.</summary>
+        public string GetNullableString()
+        {
+            return IsNull ? null : ToString();
+        }
+
+        public int GetInt32()
+        {
+            if (IsNull)
+                throw new FormatException("The value is null.");
+            return Convert.ToInt32(Value is string ? ((string)Value).Trim() : Value, CultureInfo.InvariantCulture);
+        }
+
+        public int GetInt32Safe()
+        {
+            try { return IsNullOrEmpty ? 0 : GetInt32(); }
+            catch (FormatException) { return 0; }
+            catch (InvalidCastException) { return 0; }
+            catch (OverflowException) { return 0; }
+        }
+
+        public int? GetNullableInt32()
+        {
+            return IsNullOrEmpty ? (int?)null : GetInt32();
+        }
+
+        public decimal GetDecimal()
+        {
+            if (IsNull)
+                throw new FormatException("The value is null.");
+            return Convert.ToDecimal(Value is string ? ((string)Value).Trim() : Value, CultureInfo.InvariantCulture);
+        }
+
+        public decimal GetDecimalSafe()
+        {
+            try { return IsNullOrEmpty ? 0m : GetDecimal(); }
+            catch (FormatException) { return 0m; }
+            catch (InvalidCastException) { return 0m; }
+            catch (OverflowException) { return 0m; }
+        }
+
+        public decimal? GetNullableDecimal()
+        {
+            return IsNullOrEmpty ? (decimal?)null : GetDecimal();
+        }
+
+        /// <summary>True for true, non-zero numbers, "true", "Y", "Yes", "1"; false for their opposites.</summary>
+        public bool GetBoolean()
+        {
+            if (IsNull)
+                throw new FormatException("The value is null.");
+            if (Value is bool)
+                return (bool)Value;
+            string s = Value.ToString().Trim();
+            switch (s.ToUpperInvariant())
+            {
+                case "Y": case "YES": case "TRUE": case "T": return true;
+                case "N": case "NO": case "FALSE": case "F": case "": return false;
+            }
+            decimal d;
+            if (decimal.TryParse(s, NumberStyles.Any, CultureInfo.InvariantCulture, out d))
+                return d != 0;
+            throw new FormatException("'" + s + "' is not a boolean value.");
+        }
+
+        public bool GetBooleanSafe()
+        {
+            try { return !IsNull && GetBoolean(); }
+            catch (FormatException) { return false; }
+        }
+
+        /// <summary>A "Y"/"N" indicator column as a bool.</summary>
+        public bool GetIndicator()
+        {
+            return GetBoolean();
+        }
+
+        public bool GetIndicatorSafe()
+        {
+            return GetBooleanSafe();
+        }
+
+        public Guid GetGuid()
+        {
+            if (IsNull)
+                throw new FormatException("The value is null.");
+            return Value is Guid ? (Guid)Value : new Guid(Value.ToString().Trim());
+        }
+
+        /// <summary>A database uniqueidentifier as a Guid.</summary>
+        public Guid GetSysGuid()
+        {
+            return GetGuid();
+        }
+
+        public Guid GetSysGuidSafe()
+        {
+            return IsGUID ? GetGuid() : Guid.Empty;
+        }
+
+        public Guid? GetNullableSysGuidSafe()
+        {
+            return IsGUID ? GetGuid() : (Guid?)null;
+        }
+
+        /// <summary>
+        /// The value as a date: a DateTime, an HL7 date (yyyy[MM[dd[HH[mm[ss[.ffff]]]]]][+/-zzzz]) or any text
+        /// DateTime.Parse reads. Empty text, zero dates and other text throw FormatException.
+        /// </summary>
+        public DateTime GetDateTime()
+        {
+            if (Value is DateTime)
+                return (DateTime)Value;
+            string s = IsNull ? string.Empty : Value.ToString().Trim();
+            Match m = s_Hl7Date.Match(s);
+            if (m.Success)
+            {
+                try
+                {
+                    DateTime d = new DateTime(int.Parse(m.Groups[1].Value), Part(m, 2, 1), Part(m, 3, 1), Part(m, 4, 0), Part(m, 5, 0), Part(m, 6, 0));
+                    if (m.Groups[7].Success)
+                        d = d.AddMilliseconds(double.Parse("0." + m.Groups[7].Value, CultureInfo.InvariantCulture) * 1000);
+                    return d;
+                }
+                catch (ArgumentOutOfRangeException)
+                {
+                    throw new FormatException("'" + s + "' is not a valid date.");
+                }
+            }
+            return DateTime.Parse(s, CultureInfo.CurrentCulture);
+        }
+
+        private static int Part(Match m, int group, int dflt)
+        {
+            return m.Groups[group].Success ? int.Parse(m.Groups[group].Value, CultureInfo.InvariantCulture) : dflt;
+        }
+
+        public DateTime GetDateTimeSafe()
+        {
+            try { return GetDateTime(); }
+            catch (FormatException) { return DateTime.MinValue; }
+        }
+
+        /// <summary>The date as yyyyMMdd, or an empty string when there is none.</summary>
+        public string GetDateInyyyyMMdd()
+        {
+            DateTime d = GetDateTimeSafe();
+            return d == DateTime.MinValue ? string.Empty : d.ToString("yyyyMMdd", CultureInfo.InvariantCulture);
+        }
+    }
+}

@@ -1,0 +1,14 @@
+using GalraNo.Erx.Signing;
+using Xunit;
+
+namespace GalraNo.Layer0.Tests
+{
+    public class ErxSigningTests
+    {
+        [Fact]
+        public void ResourceThatHoldsNoCertificateGivesNoCertificate()
+        {
+            Assert.Null(ApplicationSigningCertificate.GetCertificate());
+        }
+    }
+}
