@@ -10,7 +10,8 @@ runner="${packages%/}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 rm -rf TestResults && mkdir -p TestResults
 status=0
 for proj in $(dotnet sln Enterprise.sln list | grep '^tests/' | tr '\\' '/'); do
-  name=$(basename "$proj" | sed 's/\.[cv][sb]proj$//')
+  name=$(sed -n 's:.*<AssemblyName>\(.*\)</AssemblyName>.*:\1:p' "$proj")
+  [ -n "$name" ] || name=$(basename "$proj" | sed 's/\.[cv][sb]proj$//')
   dll="$(dirname "$proj")/bin/Release/net48/$name.dll"
   mono "$runner" "$dll" -noshadow -nologo -xml "TestResults/$name.xml" || status=1
 done

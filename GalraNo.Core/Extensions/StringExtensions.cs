@@ -1,0 +1,38 @@
+using System.Collections;
+using System.Collections.Generic;
+using System.Globalization;
+using System.Text;
+
+namespace GalraNo.Core.Extensions
+{
+    public static class StringExtensions
+    {
+        /// <summary>string.Format with the format as the target: "{0}\\{1}.log".FormatStr(dir, name).</summary>
+        public static string FormatStr(this string format, params object[] args)
+        {
+            return string.Format(CultureInfo.CurrentCulture, format, args);
+        }
+
+        public static byte[] ToUtf8Bytes(this string text)
+        {
+            return text == null ? null : Encoding.UTF8.GetBytes(text);
+        }
+    }
+
+    public static class EnumerableExtensions
+    {
+        /// <summary>The items as a List (the same list when it is one already).</summary>
+        public static List<T> AsList<T>(this IEnumerable<T> items)
+        {
+            return items as List<T> ?? new List<T>(items);
+        }
+
+        public static ArrayList ToArrayList(this IEnumerable items)
+        {
+            ArrayList list = new ArrayList();
+            foreach (object o in items)
+                list.Add(o);
+            return list;
+        }
+    }
+}

@@ -1,0 +1,177 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.Common;
+using GalraNo.Data.GenericProvider;
+
+namespace GalraNo.Data
+{
+    /// <summary>
+    /// The rows of a query held in memory, keyed by the table's primary key; rows added, changed or merged
+    /// are written back to the queried table by Update.
+    /// </summary>
+    public class SmartDataTable : IEnumerable<SmartRow>, IDisposable
+    {
+        private readonly string m_CommandText;
+        private readonly SmartParam[] m_Parameters;
+        private readonly Concurrency m_Concurrency;
+        private DataTable m_Table;
+
+        public SmartDataTable(string commandText, DatabaseClient client, params SmartParam[] parameters)
+            : this(commandText, client, Concurrency.LastCallWins, parameters)
+        {
+        }
+
+        public SmartDataTable(string commandText, DatabaseClient client, Concurrency concurrency, params SmartParam[] parameters)
+        {
+            m_CommandText = commandText;
+            m_Parameters = parameters ?? new SmartParam[0];
+            m_Concurrency = concurrency;
+            DatabaseClient = client;
+            m_Table = new DataTable();
+            using (DBCommand cmd = client.CreateDBCommand(commandText, m_Parameters))
+            {
+                DbDataAdapter adapter = ProviderFactory.CreateDataAdapter(client.DBDriverType);
+                ((IDbDataAdapter)adapter).SelectCommand = cmd.Command;
+                if (concurrency != Concurrency.ReadOnly && !SqlText.IsProcedureName(commandText))
+                    adapter.MissingSchemaAction = MissingSchemaAction.AddWithKey;
+                cmd.Run(() => adapter.Fill(m_Table));
+            }
+        }
+
+        /// <summary>The client that Update (and GetDate values) use.</summary>
+        public DatabaseClient DatabaseClient { get; set; }
+
+        public DataTable DataTable
+        {
+            get { return m_Table; }
+        }
+
+        public DataColumnCollection Columns
+        {
+            get { return m_Table.Columns; }
+        }
+
+        public DataRowCollection Rows
+        {
+            get { return m_Table.Rows; }
+        }
+
+        public int Count
+        {
+            get { return m_Table.Rows.Count; }
+        }
+
+        public SmartRow this[int index]
+        {
+            get { return new SmartRow(this, m_Table.Rows[index]); }
+        }
+
+        public SmartRow NewRow()
+        {
+            return new SmartRow(this, m_Table.NewRow());
+        }
+
+        public void Add(SmartRow row)
+        {
+            m_Table.Rows.Add(row.DataRow);
+        }
+
+        /// <summary>The row with these primary-key values, or null.</summary>
+        public SmartRow Find(params object[] keyValues)
+        {
+            for (int i = 0; i < keyValues.Length; i++)
+            {
+                var ng = keyValues[i] as GalraNo.Core.NGValue;
+                if (ng != null)
+                    keyValues[i] = ng.Value;
+            }
+            DataRow row = keyValues.Length == 1 ? m_Table.Rows.Find(keyValues[0]) : m_Table.Rows.Find(keyValues);
+            return row == null ? null : new SmartRow(this, row);
+        }
+
+        public void Merge(DataTable table, bool preserveChanges, MissingSchemaAction missingSchemaAction)
+        {
+            m_Table.Merge(table, preserveChanges, missingSchemaAction);
+        }
+
+        /// <summary>Merges the rows as new ones: rows whose key is here already change it, the others are inserted.</summary>
+        public void MergeForceAdd(DataTable table, bool preserveChanges, MissingSchemaAction missingSchemaAction)
+        {
+            DataTable copy = table.Copy();
+            foreach (DataRow r in copy.Rows)
+            {
+                if (r.RowState == DataRowState.Unchanged)
+                    r.SetAdded();
+            }
+            m_Table.Merge(copy, preserveChanges, missingSchemaAction);
+        }
+
+        /// <summary>Writes added, changed and deleted rows to the database.</summary>
+        public void Update()
+        {
+            UpdateAndCount();
+        }
+
+        /// <summary>Writes the changes; returns the number of rows written.</summary>
+        public int UpdateAndCount()
+        {
+            if (m_Concurrency == Concurrency.ReadOnly)
+                throw new SmartDBException("The table was read as read-only and cannot be updated.");
+            DatabaseClient client = DatabaseClient;
+            if (client == null || !client.IsConnected)
+                throw new SmartDBException("The table has no open DatabaseClient to update through.");
+            using (DBCommand select = client.CreateDBCommand(m_CommandText, m_Parameters))
+            {
+                DbDataAdapter adapter = ProviderFactory.CreateDataAdapter(client.DBDriverType);
+                ((IDbDataAdapter)adapter).SelectCommand = select.Command;
+                using (DbCommandBuilder builder = ProviderFactory.CreateCommandBuilder(client.DBDriverType, adapter))
+                {
+                    builder.ConflictOption = m_Concurrency == Concurrency.Optimistic
+                        ? ConflictOption.CompareAllSearchableValues : ConflictOption.OverwriteChanges;
+                    return select.Run(() =>
+                    {
+                        DbCommand insert = builder.GetInsertCommand();
+                        DbCommand update = builder.GetUpdateCommand();
+                        DbCommand delete = builder.GetDeleteCommand();
+                        foreach (DbCommand c in new[] { insert, update, delete })
+                        {
+                            c.Transaction = client.CurrentTransaction;
+                            c.CommandTimeout = client.SmartCommandTimeout;
+                        }
+                        ((IDbDataAdapter)adapter).InsertCommand = insert;
+                        ((IDbDataAdapter)adapter).UpdateCommand = update;
+                        ((IDbDataAdapter)adapter).DeleteCommand = delete;
+                        return adapter.Update(m_Table);
+                    });
+                }
+            }
+        }
+
+        internal DateTime ServerNow()
+        {
+            return DatabaseClient != null && DatabaseClient.IsConnected ? DatabaseClient.ServerNow() : DateTime.Now;
+        }
+
+        public IEnumerator<SmartRow> GetEnumerator()
+        {
+            foreach (DataRow row in m_Table.Rows)
+                yield return new SmartRow(this, row);
+        }
+
+        IEnumerator IEnumerable.GetEnumerator()
+        {
+            return GetEnumerator();
+        }
+
+        public void Dispose()
+        {
+            if (m_Table != null)
+            {
+                m_Table.Dispose();
+                m_Table = null;
+            }
+        }
+    }
+}

@@ -1,0 +1,76 @@
+using System;
+using System.Collections.Generic;
+using System.Text;
+
+namespace GalraNo.Data
+{
+    /// <summary>
+    /// Statement text as the callers write it (@name markers, or a bare procedure name) turned into what
+    /// the driver takes: for ODBC, ? markers in order of appearance and "{call proc(?,...)}".
+    /// </summary>
+    internal static class SqlText
+    {
+        /// <summary>A text without white space or parentheses is the name of a stored procedure.</summary>
+        public static bool IsProcedureName(string text)
+        {
+            if (string.IsNullOrEmpty(text))
+                return false;
+            foreach (char c in text.Trim())
+            {
+                if (char.IsWhiteSpace(c) || c == '(' || c == '{' || c == '?')
+                    return false;
+            }
+            return true;
+        }
+
+        /// <summary>
+        /// Replaces each @name (outside quotes; not @@name) with the marker, listing the names in order.
+        /// Names not in <paramref name="known"/> are left as they are.
+        /// </summary>
+        public static string ReplaceNamedMarkers(string text, Func<string, bool> known, Func<string, string> marker, List<string> order)
+        {
+            var sb = new StringBuilder(text.Length);
+            int i = 0;
+            while (i < text.Length)
+            {
+                char c = text[i];
+                if (c == '\'' || c == '"')
+                {
+                    int j = text.IndexOf(c, i + 1);
+                    while (j >= 0 && j + 1 < text.Length && text[j + 1] == c)
+                        j = text.IndexOf(c, j + 2);
+                    j = j < 0 ? text.Length - 1 : j;
+                    sb.Append(text, i, j - i + 1);
+                    i = j + 1;
+                    continue;
+                }
+                if (c == '-' && i + 1 < text.Length && text[i + 1] == '-')
+                {
+                    int j = text.IndexOf('\n', i);
+                    j = j < 0 ? text.Length : j;
+                    sb.Append(text, i, j - i);
+                    i = j;
+                    continue;
+                }
+                if (c == '@' && i + 1 < text.Length && (char.IsLetter(text[i + 1]) || text[i + 1] == '_')
+                    && (i == 0 || text[i - 1] != '@'))
+                {
+                    int j = i + 1;
+                    while (j < text.Length && (char.IsLetterOrDigit(text[j]) || text[j] == '_' || text[j] == '#' || text[j] == '$'))
+                        j++;
+                    string name = text.Substring(i + 1, j - i - 1);
+                    if (known(name))
+                    {
+                        order.Add(name);
+                        sb.Append(marker(name));
+                        i = j;
+                        continue;
+                    }
+                }
+                sb.Append(c);
+                i++;
+            }
+            return sb.ToString();
+        }
+    }
+}

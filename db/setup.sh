@@ -1,0 +1,59 @@
+#!/bin/sh
+# Local database for the GalraNo.Data client: PostgreSQL 15 on 127.0.0.1, reached through unixODBC
+# and psqlODBC by the DSN the code names (Interface58UD2). Idempotent; run as root.
+set -e
+DSN=Interface58UD2
+DB=interface58ud2
+DBUSER=testuser
+DBPASS='<password>'
+HERE=$(cd "$(dirname "$0")" && pwd)
+
+need=""
+command -v pg_ctlcluster >/dev/null 2>&1 || need="$need postgresql"
+command -v odbcinst >/dev/null 2>&1 || need="$need unixodbc"
+[ -e /usr/lib/x86_64-linux-gnu/odbc/psqlodbcw.so ] || ls /usr/lib/*/odbc/psqlodbcw.so >/dev/null 2>&1 || need="$need odbc-postgresql"
+if [ -n "$need" ]; then
+    apt-get update -qq
+    DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need
+fi
+
+# Start the cluster (the first one pg_lsclusters lists).
+set -- $(pg_lsclusters -h | head -1)
+VER=$1; CLU=$2
+if [ -z "$VER" ]; then
+    VER=$(ls /usr/lib/postgresql | sort -n | tail -1); CLU=main
+    pg_createcluster "$VER" "$CLU"
+    set -- $(pg_lsclusters -h | head -1)
+fi
+PORT=$3
+if ! pg_lsclusters -h | awk -v v="$VER" -v c="$CLU" '$1==v && $2==c {print $4}' | grep -q online; then
+    pg_ctlcluster "$VER" "$CLU" start
+fi
+
+psql_su() { su postgres -c "psql -p $PORT -v ON_ERROR_STOP=1 -qAt $*"; }
+psql_su "-c \"SELECT 1 FROM pg_roles WHERE rolname='$DBUSER'\"" | grep -q 1 || \
+    psql_su "-c \"CREATE ROLE $DBUSER LOGIN PASSWORD '$DBPASS'\""
+psql_su "-c \"ALTER ROLE $DBUSER LOGIN PASSWORD '$DBPASS'\""
+psql_su "-c \"SELECT 1 FROM pg_database WHERE datname='$DB'\"" | grep -q 1 || \
+    psql_su "-c \"CREATE DATABASE $DB OWNER $DBUSER\""
+
+# The DSN (system-wide): driver from /etc/odbcinst.ini.
+tmp=$(mktemp)
+cat > "$tmp" <<INI
+[$DSN]
+Description=GalraNo local database
+Driver=PostgreSQL Unicode
+Servername=127.0.0.1
+Port=$PORT
+Database=$DB
+UseServerSidePrepare=1
+INI
+odbcinst -i -s -l -r < "$tmp" >/dev/null
+rm -f "$tmp"
+
+# Schema files, in name order, as the database owner.
+for f in "$HERE"/*.sql; do
+    [ -e "$f" ] || continue
+    PGOPTIONS="-c client_min_messages=warning" PGPASSWORD="$DBPASS" psql -h 127.0.0.1 -p "$PORT" -U "$DBUSER" -d "$DB" -v ON_ERROR_STOP=1 -q -f "$f"
+done
+echo "db/setup.sh: DSN $DSN -> postgresql://127.0.0.1:$PORT/$DB as $DBUSER"
