@@ -16,6 +16,13 @@ namespace GalraNo.Core.Logging
         private readonly object m_Lock = new object();
         private bool m_Disposed;
 
+        /// <summary>A writer that keeps its entries elsewhere than in a file (it overrides WriteEntry).</summary>
+        protected LogWriter(string name)
+        {
+            logName = name;
+            ArchiveFilesToKeep = -1;
+        }
+
         protected LogWriter(string name, string filePath, string archivePath, int maxFileSizeMB)
         {
             if (string.IsNullOrEmpty(filePath))
@@ -62,13 +69,22 @@ namespace GalraNo.Core.Logging
             {
                 if (m_Disposed)
                     throw new ObjectDisposedException(GetType().Name);
-                ArchiveIfFull();
-                File.AppendAllText(FilePath, FormatMessage(msg));
+                WriteEntry(msg);
             }
         }
 
-        /// <summary>The text one entry adds to the file, line end included.</summary>
-        protected abstract string FormatMessage(QueueMsg msg);
+        /// <summary>Stores one entry: appends its text to the file (archiving a full file first).</summary>
+        protected virtual void WriteEntry(QueueMsg msg)
+        {
+            ArchiveIfFull();
+            File.AppendAllText(FilePath, FormatMessage(msg));
+        }
+
+        /// <summary>The text one entry adds to the file, line end included: "yyyy-MM-dd HH:mm:ss.fff LVL message".</summary>
+        protected virtual string FormatMessage(QueueMsg msg)
+        {
+            return string.Format("{0:yyyy-MM-dd HH:mm:ss.fff} {1} {2}{3}", msg.dateTime, QueueMsg.LevelText(msg.level), msg.msg, Environment.NewLine);
+        }
 
         private void ArchiveIfFull()
         {
@@ -100,7 +116,7 @@ namespace GalraNo.Core.Logging
         }
     }
 
-    /// <summary>Writes plain text lines: "yyyy-MM-dd HH:mm:ss.fff LVL message".</summary>
+    /// <summary>Writes plain text lines (LogWriter.FormatMessage).</summary>
     public class TextLogWriter : LogWriter
     {
         public TextLogWriter(string name, string filePath) : this(name, filePath, null)
@@ -110,11 +126,6 @@ namespace GalraNo.Core.Logging
         public TextLogWriter(string name, string filePath, string archivePath)
             : base(name, filePath, archivePath, DefaultMaxFileSizeMB)
         {
-        }
-
-        protected override string FormatMessage(QueueMsg msg)
-        {
-            return string.Format("{0:yyyy-MM-dd HH:mm:ss.fff} {1} {2}{3}", msg.time, QueueMsg.LevelText(msg.level), msg.msg, Environment.NewLine);
         }
     }
 }

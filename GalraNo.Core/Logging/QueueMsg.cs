@@ -10,7 +10,7 @@ namespace GalraNo.Core.Logging
         public LogLevel level;
         public string logName;
         public Hashtable extraInfo;
-        public DateTime time;
+        public DateTime dateTime;
 
         public QueueMsg(string message) : this(message, LogLevel.INF, null, null)
         {
@@ -22,7 +22,7 @@ namespace GalraNo.Core.Logging
             this.level = level;
             this.logName = logName;
             this.extraInfo = extraInfo;
-            this.time = DateTime.Now;
+            this.dateTime = DateTime.Now;
         }
 
         /// <summary>The three-letter text of the level, as written to a log file.</summary>

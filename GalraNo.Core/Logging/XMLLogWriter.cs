@@ -41,7 +41,7 @@ namespace GalraNo.Core.Logging
             {
                 w.WriteStartElement("event");
                 w.WriteElementString("index", Interlocked.Increment(ref m_Index).ToString(CultureInfo.InvariantCulture));
-                w.WriteElementString("datetime", msg.time.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture));
+                w.WriteElementString("datetime", msg.dateTime.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture));
                 w.WriteElementString("level", QueueMsg.LevelText(msg.level));
                 w.WriteElementString("encrypted", Encrypt ? "true" : "false");
                 w.WriteElementString("message", text);
