@@ -680,7 +680,7 @@ Public Class NGEPMCDTPServiceDate
             DateTimePeriod = Value
         End Set
     End Property
-    Private Property _NGEPMIDTPSegment_Required() As Boolean
+    Private Property _NGEPMIDTPSegment_Required() As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             _NGEPMIDTPSegment_Required = Required
         End Get
@@ -777,7 +777,7 @@ Public Class NGEPMCDTPShipped
             DateTimePeriod = Value
         End Set
     End Property
-    Private Property _NGEPMIDTPSegment_Required() As Boolean
+    Private Property _NGEPMIDTPSegment_Required() As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             _NGEPMIDTPSegment_Required = Required
         End Get
@@ -877,7 +877,7 @@ Public Class NGEPMCDTPSimilarIll
             DateTimePeriod = Value
         End Set
     End Property
-    Private Property _NGEPMIDTPSegment_Required() As Boolean
+    Private Property _NGEPMIDTPSegment_Required() As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             _NGEPMIDTPSegment_Required = Required
         End Get
@@ -995,7 +995,7 @@ Public Class NGEPMCDTPStatement
             DateTimePeriod = Value
         End Set
     End Property
-    Private Property _NGEPMIDTPSegment_Required() As Boolean
+    Private Property _NGEPMIDTPSegment_Required() As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             _NGEPMIDTPSegment_Required = Required
         End Get
@@ -1111,7 +1111,7 @@ Public Class NGEPMCDTPSubmittal
             DateTimePeriod = Value
         End Set
     End Property
-    Private Property _NGEPMIDTPSegment_Required() As Boolean
+    Private Property _NGEPMIDTPSegment_Required() As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             _NGEPMIDTPSegment_Required = Required
         End Get
@@ -1215,7 +1215,7 @@ Public Class NGEPMCDTPTest
             DateTimePeriod = Value
         End Set
     End Property
-    Private Property _NGEPMIDTPSegment_Required() As Boolean
+    Private Property _NGEPMIDTPSegment_Required() As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             _NGEPMIDTPSegment_Required = Required
         End Get
@@ -1312,7 +1312,7 @@ Public Class NGEPMCDTPTherapy
             DateTimePeriod = Value
         End Set
     End Property
-    Private Property _NGEPMIDTPSegment_Required() As Boolean
+    Private Property _NGEPMIDTPSegment_Required() As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             _NGEPMIDTPSegment_Required = Required
         End Get
@@ -1411,7 +1411,7 @@ Public Class NGEPMCDTPTreatment
             DateTimePeriod = Value
         End Set
     End Property
-    Private Property _NGEPMIDTPSegment_Required() As Boolean
+    Private Property _NGEPMIDTPSegment_Required() As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             _NGEPMIDTPSegment_Required = Required
         End Get

@@ -76,7 +76,7 @@ Public Class NGEPMCDTPDOB
     End Property
 
     Private mbRequired As Boolean
-    Private Property _NGEPMIDTPSegment_Required As Boolean
+    Private Property _NGEPMIDTPSegment_Required As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             Return Required
         End Get

@@ -78,7 +78,7 @@ Public Class NGEPMCDTPDischarge
     End Property
 
     Private mbRequired As Boolean
-    Private Property _NGEPMIDTPSegment_Required As Boolean
+    Private Property _NGEPMIDTPSegment_Required As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             Return Required
         End Get

@@ -95,7 +95,7 @@ Public Class NGEPMCDTPInstClmSvc
     End Property
 
     Private mbRequired As Boolean
-    Private Property _NGEPMIDTPSegment_Required As Boolean
+    Private Property _NGEPMIDTPSegment_Required As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             Return Required
         End Get

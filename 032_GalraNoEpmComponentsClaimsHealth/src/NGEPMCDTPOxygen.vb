@@ -79,7 +79,7 @@ Public Class NGEPMCDTPOxygen
     End Property
 
     Private mbRequired As Boolean
-    Private Property _NGEPMIDTPSegment_Required As Boolean
+    Private Property _NGEPMIDTPSegment_Required As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             Return Required
         End Get

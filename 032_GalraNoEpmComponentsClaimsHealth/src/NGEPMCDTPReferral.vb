@@ -77,7 +77,7 @@ Public Class NGEPMCDTPReferral
     End Property
 
     Private mbRequired As Boolean
-    Private Property _NGEPMIDTPSegment_Required As Boolean
+    Private Property _NGEPMIDTPSegment_Required As Boolean Implements _NGEPMIDTPSegment.Required
         Get
             Return Required
         End Get

@@ -93,7 +93,7 @@ Public Class NGEPMCAMTCreditCard
 		End Set
 	End Property
 
-	Private Property _NGEPMIAMTSegment_Required() As Boolean
+	Private Property _NGEPMIAMTSegment_Required() As Boolean Implements _NGEPMIAMTSegment.Required
 		Get
 			_NGEPMIAMTSegment_Required = Me.Required
 		End Get

@@ -117,7 +117,7 @@ Public Class NGEPMCSBROtherSubscriber
     ''' unchanged. No field formatting happens in this class.
     ''' </summary>
     Private ReadOnly Property _NGEPMISBRSegment_Print(ByVal sFieldDelimiter As String) As String _
-        Implements _NGEPMISBRSegment.Print
+        Implements _NGEPMISBRSegment.Item
         Get
             _NGEPMISBRSegment_Print = SuppressPrintFields(Me, sFieldDelimiter)
         End Get

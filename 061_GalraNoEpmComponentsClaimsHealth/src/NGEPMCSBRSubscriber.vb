@@ -110,11 +110,7 @@ Public Class NGEPMCSBRSubscriber
         End Set
     End Property
 
-    ''' <summary>
-    ''' SBR06 is not part of _NGEPMISBRSegment, so the renderer can only see it through this class,
-    ''' not through the interface.
-    ''' </summary>
-    Public Property SBR06() As String
+    Public Property SBR06() As String Implements _NGEPMISBRSegment.SBR06
         Get
             Select Case meBenefitsCoordCode
                 Case NGEPMCSBRSegments.SBRSubscriberBenefitsCoordCodes.SBRSubscriberBenefitsCoordCodesCOB

@@ -2,8 +2,7 @@ Option Strict On
 Option Explicit On
 
 ''' <summary>
-''' Segment fields as claim-file code strings. SBR06 is absent, so only implementing classes expose
-''' it.
+''' Segment fields as claim-file code strings.
 ''' </summary>
 Public Interface _NGEPMISBRSegment
     ReadOnly Property SegName() As String
@@ -12,6 +11,7 @@ Public Interface _NGEPMISBRSegment
     Property SBR03() As String
     Property SBR04() As String
     Property SBR05() As String
+    Property SBR06() As String
     Property SBR07() As String
     Property SBR08() As String
     Property SBR09() As String

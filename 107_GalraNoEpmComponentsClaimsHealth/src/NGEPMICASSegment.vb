@@ -22,7 +22,7 @@ Public Class NGEPMICASSegment
     ''' <summary>
     ''' The getter assigns nothing, so reads give the Boolean default, False.
     ''' </summary>
-    Public Property Required() As Boolean
+    Public Property Required() As Boolean Implements _NGEPMICASSegment.Required
         Get
 
         End Get
@@ -35,7 +35,7 @@ Public Class NGEPMICASSegment
     ''' CAS01 to CAS19 all read as String.Empty whatever was set, so a read never gives Nothing and
     ''' callers need no Nothing check before joining fields.
     ''' </summary>
-    Public Property CAS01() As String
+    Public Property CAS01() As String Implements _NGEPMICASSegment.CAS01
         Get
             CAS01 = String.Empty
         End Get
@@ -44,7 +44,7 @@ Public Class NGEPMICASSegment
         End Set
     End Property
 
-    Public Property CAS02() As String
+    Public Property CAS02() As String Implements _NGEPMICASSegment.CAS02
         Get
             CAS02 = String.Empty
         End Get
@@ -53,7 +53,7 @@ Public Class NGEPMICASSegment
         End Set
     End Property
 
-    Public Property CAS03() As String
+    Public Property CAS03() As String Implements _NGEPMICASSegment.CAS03
         Get
             CAS03 = String.Empty
         End Get
@@ -62,7 +62,7 @@ Public Class NGEPMICASSegment
         End Set
     End Property
 
-    Public Property CAS04() As String
+    Public Property CAS04() As String Implements _NGEPMICASSegment.CAS04
         Get
             CAS04 = String.Empty
         End Get
@@ -72,7 +72,7 @@ Public Class NGEPMICASSegment
     End Property
 
 
-    Public Property CAS05() As String
+    Public Property CAS05() As String Implements _NGEPMICASSegment.CAS05
         Get
             CAS05 = String.Empty
         End Get
@@ -81,7 +81,7 @@ Public Class NGEPMICASSegment
         End Set
     End Property
 
-    Public Property CAS06() As String
+    Public Property CAS06() As String Implements _NGEPMICASSegment.CAS06
         Get
             CAS06 = String.Empty
         End Get
@@ -90,7 +90,7 @@ Public Class NGEPMICASSegment
         End Set
     End Property
 
-    Public Property CAS07() As String
+    Public Property CAS07() As String Implements _NGEPMICASSegment.CAS07
         Get
             CAS07 = String.Empty
         End Get
@@ -99,7 +99,7 @@ Public Class NGEPMICASSegment
         End Set
     End Property
 
-    Public Property CAS08() As String
+    Public Property CAS08() As String Implements _NGEPMICASSegment.CAS08
         Get
             CAS08 = String.Empty
         End Get
@@ -108,7 +108,7 @@ Public Class NGEPMICASSegment
         End Set
     End Property
 
-    Public Property CAS09() As String
+    Public Property CAS09() As String Implements _NGEPMICASSegment.CAS09
         Get
             CAS09 = String.Empty
         End Get
@@ -117,7 +117,7 @@ Public Class NGEPMICASSegment
         End Set
     End Property
 
-    Public Property CAS10() As String
+    Public Property CAS10() As String Implements _NGEPMICASSegment.CAS10
         Get
             CAS10 = String.Empty
         End Get
@@ -126,7 +126,7 @@ Public Class NGEPMICASSegment
         End Set
     End Property
 
-    Public Property CAS11() As String
+    Public Property CAS11() As String Implements _NGEPMICASSegment.CAS11
         Get
             CAS11 = String.Empty
         End Get
@@ -134,7 +134,7 @@ Public Class NGEPMICASSegment
 
         End Set
     End Property
-    Public Property CAS12() As String
+    Public Property CAS12() As String Implements _NGEPMICASSegment.CAS12
         Get
             CAS12 = String.Empty
         End Get
@@ -142,7 +142,7 @@ Public Class NGEPMICASSegment
 
         End Set
     End Property
-    Public Property CAS13() As String
+    Public Property CAS13() As String Implements _NGEPMICASSegment.CAS13
         Get
             CAS13 = String.Empty
         End Get
@@ -150,7 +150,7 @@ Public Class NGEPMICASSegment
 
         End Set
     End Property
-    Public Property CAS14() As String
+    Public Property CAS14() As String Implements _NGEPMICASSegment.CAS14
         Get
             CAS14 = String.Empty
         End Get
@@ -158,7 +158,7 @@ Public Class NGEPMICASSegment
 
         End Set
     End Property
-    Public Property CAS15() As String
+    Public Property CAS15() As String Implements _NGEPMICASSegment.CAS15
         Get
             CAS15 = String.Empty
         End Get
@@ -166,7 +166,7 @@ Public Class NGEPMICASSegment
 
         End Set
     End Property
-    Public Property CAS16() As String
+    Public Property CAS16() As String Implements _NGEPMICASSegment.CAS16
         Get
             CAS16 = String.Empty
         End Get
@@ -174,7 +174,7 @@ Public Class NGEPMICASSegment
 
         End Set
     End Property
-    Public Property CAS17() As String
+    Public Property CAS17() As String Implements _NGEPMICASSegment.CAS17
         Get
             CAS17 = String.Empty
         End Get
@@ -182,7 +182,7 @@ Public Class NGEPMICASSegment
 
         End Set
     End Property
-    Public Property CAS18() As String
+    Public Property CAS18() As String Implements _NGEPMICASSegment.CAS18
         Get
             CAS18 = String.Empty
         End Get
@@ -190,7 +190,7 @@ Public Class NGEPMICASSegment
 
         End Set
     End Property
-    Public Property CAS19() As String
+    Public Property CAS19() As String Implements _NGEPMICASSegment.CAS19
         Get
             CAS19 = String.Empty
         End Get
@@ -201,7 +201,7 @@ Public Class NGEPMICASSegment
     ''' <summary>
     ''' Returns String.Empty for any delimiter values, including Nothing or empty ones.
     ''' </summary>
-    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String
+    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMICASSegment.Item
         Get
             Dim sPrintString = String.Empty
 

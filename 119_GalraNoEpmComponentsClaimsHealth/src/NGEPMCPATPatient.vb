@@ -374,7 +374,7 @@ Public Class NGEPMCPATPatient
     ''' The output starts with PAT01 and contains no segment name. Trailing empty fields are cut by
     ''' SuppressPrintFields.
     ''' </summary>
-    Private Overloads ReadOnly Property _NGEPMIPATSegment_Item(ByVal sFieldDelimiter As String) As String Implements _NGEPMIPATSegment.PrintString
+    Private Overloads ReadOnly Property _NGEPMIPATSegment_Item(ByVal sFieldDelimiter As String) As String Implements _NGEPMIPATSegment.PrintsegmentString
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get

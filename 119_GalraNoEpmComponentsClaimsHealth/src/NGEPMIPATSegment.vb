@@ -17,7 +17,7 @@ Public Class NGEPMIPATSegment
     ''' Returns an empty string whatever delimiter is given, unlike NGEPMCPATPatient, which builds
     ''' its text through SuppressPrintFields.
     ''' </summary>
-    Public Overloads ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIPATSegment.PrintString
+    Public Overloads ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIPATSegment.PrintsegmentString
         Get
             Return String.Empty
         End Get

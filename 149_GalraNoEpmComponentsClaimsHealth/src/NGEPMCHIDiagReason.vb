@@ -684,7 +684,7 @@ Public Class NGEPMCHIDiagReason
     ''' Formatting is left entirely to SuppressPrintFields, which is handed this object and both
     ''' delimiters. Each position it reads comes from the getters above.
     ''' </summary>
-    Private ReadOnly Property _NGEPMIHISegment_ToString(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMIHISegment_ToString(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get
@@ -694,7 +694,7 @@ Public Class NGEPMCHIDiagReason
     ''' This routes through the public Required property, so a True written here also raises the
     ''' parent's segment count.
     ''' </summary>
-    Private Property _NGEPMIHISegment_Required() As Boolean
+    Private Property _NGEPMIHISegment_Required() As Boolean Implements _NGEPMIHISegment.Required
         Get
             _NGEPMIHISegment_Required = Required
         End Get

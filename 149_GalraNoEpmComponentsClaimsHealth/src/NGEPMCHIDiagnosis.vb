@@ -1069,7 +1069,7 @@ Public Class NGEPMCHIDiagnosis
     ''' modHISegment.SuppressPrintFields. The delimiters are supplied by the caller on each read,
     ''' not stored here.
     ''' </summary>
-    Private ReadOnly Property NGEPMIHISegment_Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String
+    Private ReadOnly Property NGEPMIHISegment_Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             NGEPMIHISegment_Item = modHISegment.SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get
@@ -1079,7 +1079,7 @@ Public Class NGEPMCHIDiagnosis
     ''' Goes through the public Required property rather than the field, so setting True here also
     ''' updates the parent's segment count.
     ''' </summary>
-    Private Property NGEPMIHISegment_Required As Boolean
+    Private Property NGEPMIHISegment_Required As Boolean Implements _NGEPMIHISegment.Required
         Get
             NGEPMIHISegment_Required = Required
         End Get

@@ -587,7 +587,7 @@ Public Class NGEPMCHIDRG
     ''' Formatting is left to SuppressPrintFields with this object and both delimiters. What it
     ''' reads is the fixed "DR", the stored code and empty strings everywhere else.
     ''' </summary>
-    Private ReadOnly Property _NGEPMIHISegment_ToString(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMIHISegment_ToString(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get
@@ -597,7 +597,7 @@ Public Class NGEPMCHIDRG
     ''' This routes through the public Required property, so a True written here raises the
     ''' parent's segment count the same way.
     ''' </summary>
-    Private Property _NGEPMIHISegment_Required() As Boolean
+    Private Property _NGEPMIHISegment_Required() As Boolean Implements _NGEPMIHISegment.Required
         Get
             _NGEPMIHISegment_Required = Required
         End Get

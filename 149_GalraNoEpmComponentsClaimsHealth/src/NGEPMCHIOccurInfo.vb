@@ -1060,7 +1060,7 @@ Public Class NGEPMCHIOccurInfo
     ''' and reads the HIxxyy members above. The delimiters come from the caller on each read and are
     ''' not kept here, so the same instance can print with different delimiters.
     ''' </summary>
-    Private ReadOnly Property Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.Item
+    Private ReadOnly Property Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             'do not print the trailing composite field delimiters
             Return modHISegment.SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)

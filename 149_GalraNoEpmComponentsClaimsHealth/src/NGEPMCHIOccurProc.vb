@@ -919,7 +919,7 @@ Public Class NGEPMCHIOccurProc
     ''' unchanged. The result reflects the field values at the moment of the call, so every code and
     ''' period must be set before this is read.
     ''' </summary>
-    Private ReadOnly Property Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.Item
+    Private ReadOnly Property Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             Item = SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get

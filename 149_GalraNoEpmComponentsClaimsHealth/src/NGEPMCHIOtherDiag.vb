@@ -1114,7 +1114,7 @@ Public Class NGEPMCHIOtherDiag
     ''' The segment text is produced by SuppressPrintFields, which is given this instance and
     ''' both delimiters exactly as received.
     ''' </summary>
-    Private ReadOnly Property _NGEPMIHISegment_Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.Item
+    Private ReadOnly Property _NGEPMIHISegment_Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             _NGEPMIHISegment_Item = SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get

@@ -1431,7 +1431,7 @@ Public Class NGEPMCHIOtherProc
 	''' Nothing is cached. The text is rebuilt from the current field values with the caller's
 	''' delimiters on every read, so later property changes show up on the next read.
 	''' </summary>
-	Private ReadOnly Property I_Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.Item
+	Private ReadOnly Property I_Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
 		Get
 			I_Item = SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
 		End Get

@@ -120,11 +120,11 @@ Public Class NGEPMCHIPrincipalProcedure
             Dim sReturn As String
 
             Select Case QualCode1
-                Case GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHealthCare
+                Case GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.HI.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHealthCare
                     sReturn = "BP"
-                Case GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
+                Case GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.HI.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
                     sReturn = "BR"
-                Case GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+                Case GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.HI.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
                     sReturn = "BBR"
                 ' An unmapped enum value yields Nothing rather than an error. Concatenation turns
                 ' it into empty text, so the segment starts with the sub-field delimiter, e.g.
@@ -141,11 +141,11 @@ Public Class NGEPMCHIPrincipalProcedure
             ' Nothing or "", throws ArgumentException and leaves QualCode1 unchanged.
             Select Case value
                 Case "BP"
-                    QualCode1 = GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHealthCare
+                    QualCode1 = GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.HI.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHealthCare
                 Case "BR"
-                    QualCode1 = GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
+                    QualCode1 = GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.HI.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
                 Case "BBR"
-                    QualCode1 = GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+                    QualCode1 = GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.HI.NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
                 Case Else
                     Throw New ArgumentException("Unexpected value of '" & value & "' for NGEPMIHISegment_HI0101")
             End Select
@@ -764,7 +764,7 @@ Public Class NGEPMCHIPrincipalProcedure
     ''' neither the segment name nor a leading field delimiter; the name comes from SegName.
     ''' </summary>
     Private ReadOnly Property [_NGEPMIHISegment_this](sFieldDelimiter As String, _
-                                                       sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.Item
+                                                       sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get

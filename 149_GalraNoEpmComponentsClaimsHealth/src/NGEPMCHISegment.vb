@@ -762,7 +762,7 @@ Public Class NGEPMCHICondition
     ''' caller's field and sub-field delimiters. The element properties above are what it has to
     ''' read.
     ''' </summary>
-    Private ReadOnly Property q_this(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.this
+    Private ReadOnly Property q_this(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get
@@ -1416,7 +1416,7 @@ Public Class NGEPMCHIDiagAdmit
     ''' Built from this instance through SuppressPrintFields in the same way as the condition class,
     ''' so the empty and Nothing elements above are what it sees past HI01.
     ''' </summary>
-    Private ReadOnly Property q_this(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.this
+    Private ReadOnly Property q_this(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get

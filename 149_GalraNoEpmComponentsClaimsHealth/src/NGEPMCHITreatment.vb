@@ -649,7 +649,7 @@ Public Class NGEPMCHITreatment
     ''' All formatting is delegated to SuppressPrintFields, which receives this object and both
     ''' delimiters unchanged.
     ''' </summary>
-    Private ReadOnly Property _NGEPMIHISegment_Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.Item
+    Private ReadOnly Property _NGEPMIHISegment_Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMIHISegment.PrintString
         Get
             _NGEPMIHISegment_Item = SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get

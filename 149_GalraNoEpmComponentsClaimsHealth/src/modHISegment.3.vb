@@ -1,6 +1,9 @@
 Imports System.Text
 Imports GalraNo.Epm.Components.Claims.SegmentParent
 
+' This module repeats modHISegment.SuppressPrintFields, which is built from modHISegment.2.vb;
+' only the interface below is taken from this file.
+#If False Then
 Module modHISegment
 
 	Public Function SuppressPrintFields(ByVal HIObj As _NGEPMIHISegment, ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String
@@ -160,6 +163,7 @@ Module modHISegment
 	End Function
 
 End Module
+#End If
 
 Public Interface _NGEPMIHISegment
 

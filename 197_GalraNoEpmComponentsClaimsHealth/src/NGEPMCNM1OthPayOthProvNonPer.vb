@@ -130,7 +130,7 @@ Public Class NGEPMCNM1OthPayOthProvNonPer
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMINM1Segment_item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Value
+    Private ReadOnly Property _NGEPMINM1Segment_item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             ' Formatting is delegated to the shared module, using the two fixed fields.
             Return modNM1Segment.SuppressPrintFields(Me, sFieldDelimiter)

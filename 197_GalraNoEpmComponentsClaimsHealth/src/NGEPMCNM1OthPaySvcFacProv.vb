@@ -138,7 +138,7 @@ Public Class NGEPMCNM1OthPaySvcFacProv
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMINM1Segment_item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Value
+    Private ReadOnly Property _NGEPMINM1Segment_item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             ' Output formatting is delegated to the shared module using the field values
             ' below.

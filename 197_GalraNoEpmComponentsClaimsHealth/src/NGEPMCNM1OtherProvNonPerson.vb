@@ -189,7 +189,7 @@ Public Class NGEPMCNM1OtherProvNonPerson
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMINM1Segment_item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Value
+    Private ReadOnly Property _NGEPMINM1Segment_item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             ' Formatting is delegated to the shared module. This class contributes only field
             ' values.

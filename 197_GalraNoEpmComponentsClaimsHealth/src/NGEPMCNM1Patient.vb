@@ -218,7 +218,7 @@ Public Class NGEPMCNM1Patient
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMINM1Segment_item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Value
+    Private ReadOnly Property _NGEPMINM1Segment_item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             ' Formatting is delegated to the shared module. This class only supplies field
             ' values.

@@ -184,7 +184,7 @@ Public Class NGEPMCNM1RenderingNonPerson
         End Set
     End Property
 
-    Public ReadOnly Property _NGEPMINM1Segment_Item(ByVal sFieldDelimiter As String) As String
+    Public ReadOnly Property _NGEPMINM1Segment_Item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             ' Passes this object and the caller's delimiter to SuppressPrintFields to build
             ' the segment text.
@@ -192,7 +192,7 @@ Public Class NGEPMCNM1RenderingNonPerson
         End Get
     End Property
 
-    Property _NGEPMINM1Segment_Required() As Boolean
+    Property _NGEPMINM1Segment_Required() As Boolean Implements _NGEPMINM1Segment.Required
         Get
             _NGEPMINM1Segment_Required = Required
         End Get

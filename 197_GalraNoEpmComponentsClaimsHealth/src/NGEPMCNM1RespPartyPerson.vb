@@ -194,7 +194,7 @@ Public Class NGEPMCNM1RespPartyPerson
         End Get
     End Property
 
-    Public ReadOnly Property _NGEPMINM1Segment_Item(ByVal sFieldDelimiter As String) As String
+    Public ReadOnly Property _NGEPMINM1Segment_Item(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             ' Passes this object and the caller's delimiter to SuppressPrintFields to build
             ' the segment text.
@@ -202,7 +202,7 @@ Public Class NGEPMCNM1RespPartyPerson
         End Get
     End Property
 
-    Property _NGEPMINM1Segment_Required() As Boolean
+    Property _NGEPMINM1Segment_Required() As Boolean Implements _NGEPMINM1Segment.Required
         Get
             _NGEPMINM1Segment_Required = Required
         End Get

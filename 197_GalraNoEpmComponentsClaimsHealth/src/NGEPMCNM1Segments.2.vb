@@ -208,7 +208,7 @@ Public Class NGEPMCNM1Payer
     ''' This hands the instance itself and the caller's field delimiter to SuppressPrintFields, and
     ''' returns that result unchanged.
     ''' </summary>
-    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.SuppressPrintFields
+    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             _NGEPMINM1Segment_SuppressPrintFields = SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -439,7 +439,7 @@ Public Class NGEPMCNM1PayToProviderNonPer
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.SuppressPrintFields
+    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             _NGEPMINM1Segment_SuppressPrintFields = SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -702,7 +702,7 @@ Public Class NGEPMCNM1PayToProviderPerson
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.SuppressPrintFields
+    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             _NGEPMINM1Segment_SuppressPrintFields = SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -888,7 +888,7 @@ Public Class NGEPMCNM1Receiver
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.SuppressPrintFields
+    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             _NGEPMINM1Segment_SuppressPrintFields = SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -1110,7 +1110,7 @@ Public Class NGEPMCNM1Receiver275
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.SuppressPrintFields
+    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             _NGEPMINM1Segment_SuppressPrintFields = SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -1410,7 +1410,7 @@ Public Class NGEPMCNM1Referring
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.SuppressPrintFields
+    Private ReadOnly Property _NGEPMINM1Segment_SuppressPrintFields(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             _NGEPMINM1Segment_SuppressPrintFields = SuppressPrintFields(Me, sFieldDelimiter)
         End Get

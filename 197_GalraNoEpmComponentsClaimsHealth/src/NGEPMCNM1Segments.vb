@@ -180,7 +180,7 @@ Public Class NGEPMCNM1BillProvNonPerson
 			IDCode = Value
 		End Set
 	End Property
-	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.SuppressPrint
+	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.Item
 		Get
 			return SuppressPrintFields(me,sFieldDelimiter)
 		End Get
@@ -406,7 +406,7 @@ Public Class NGEPMCNM1BillProvPerson
 			IDCode = Value
 		End Set
 	End Property
-	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.SuppressPrint
+	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.Item
 		Get
 			return SuppressPrintFields(me,sFieldDelimiter)
 		End Get
@@ -626,7 +626,7 @@ Public Class NGEPMCNM1OperatingPhys
 			IDCode = Value
 		End Set
 	End Property
-	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.SuppressPrint
+	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.Item
 		Get
 			return SuppressPrintFields(me,sFieldDelimiter)
 		End Get
@@ -849,7 +849,7 @@ Public Class NGEPMCNM1OrderingProvPerson
 			IDCode = Value
 		End Set
 	End Property
-	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.SuppressPrint
+	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.Item
 		Get
 			return SuppressPrintFields(me,sFieldDelimiter)
 		End Get
@@ -984,7 +984,7 @@ Public Class NGEPMCNM1OthPayAttendNonPerson
 		Set
 		End Set
 	End Property
-	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.SuppressPrint
+	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.Item
 		Get
 			return SuppressPrintFields(me,sFieldDelimiter)
 		End Get
@@ -1122,7 +1122,7 @@ Public Class NGEPMCNM1OthPayAttendPerson
 		Set
 		End Set
 	End Property
-	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.SuppressPrint
+	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.Item
 		Get
 			return SuppressPrintFields(me,sFieldDelimiter)
 		End Get
@@ -1258,7 +1258,7 @@ Public Class NGEPMCNM1OthPayOp
 		Set
 		End Set
 	End Property
-	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.SuppressPrint
+	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.Item
 		Get
 			return SuppressPrintFields(me,sFieldDelimiter)
 		End Get
@@ -1393,7 +1393,7 @@ Public Class NGEPMCNM1OthPayOthProvPerson
 		Set
 		End Set
 	End Property
-	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.SuppressPrint
+	Private ReadOnly Property NGEPMINM1Segment_SuppressPrint(ByVal sFieldDelimiter As String) As String Implements GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.NM1._NGEPMINM1Segment.Item
 		Get
 			return SuppressPrintFields(me,sFieldDelimiter)
 		End Get

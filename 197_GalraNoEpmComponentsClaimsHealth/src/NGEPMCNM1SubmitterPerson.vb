@@ -211,13 +211,13 @@ Public Class NGEPMCNM1SubmitterPerson
 	''' Formatting is left to SuppressPrintFields, which drops only trailing empty fields after
 	''' NM102.
 	''' </summary>
-	Private ReadOnly Property _NGEPMINM1Segment_NM101_NM109(ByVal sFieldDelimiter As String) As String
+	Private ReadOnly Property _NGEPMINM1Segment_NM101_NM109(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
 		Get
 			_NGEPMINM1Segment_NM101_NM109 = SuppressPrintFields(Me, sFieldDelimiter)
 		End Get
 	End Property
 	
-	Private Property _NGEPMINM1Segment_Required() As Boolean
+	Private Property _NGEPMINM1Segment_Required() As Boolean Implements _NGEPMINM1Segment.Required
 		Get
 			_NGEPMINM1Segment_Required = Required
 		End Get

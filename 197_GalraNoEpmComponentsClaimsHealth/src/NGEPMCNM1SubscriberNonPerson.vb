@@ -196,7 +196,7 @@ Public Class NGEPMCNM1SubscriberNonPerson
     ''' The whole object goes to SuppressPrintFields with the delimiter; this class adds no
     ''' formatting of its own.
     ''' </summary>
-    Private ReadOnly Property _NGEPMINM1Segment_PrintSegment(ByVal sFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMINM1Segment_PrintSegment(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -206,7 +206,7 @@ Public Class NGEPMCNM1SubscriberNonPerson
     ''' Goes through the public Required, so setting True here also raises the parent's segment
     ''' count.
     ''' </summary>
-    Private Property _NGEPMINM1Segment_Required() As Boolean
+    Private Property _NGEPMINM1Segment_Required() As Boolean Implements _NGEPMINM1Segment.Required
         Get
             Return Me.Required
         End Get

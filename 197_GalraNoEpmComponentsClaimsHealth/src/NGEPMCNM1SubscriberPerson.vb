@@ -214,7 +214,7 @@ Public Class NGEPMCNM1SubscriberPerson
     ''' <summary>
     ''' The whole object goes to SuppressPrintFields with the delimiter.
     ''' </summary>
-    Private ReadOnly Property _NGEPMINM1Segment_PrintSegment(ByVal sFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMINM1Segment_PrintSegment(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -224,7 +224,7 @@ Public Class NGEPMCNM1SubscriberPerson
     ''' Goes through the public Required, so setting True here also raises the parent's segment
     ''' count.
     ''' </summary>
-    Private Property _NGEPMINM1Segment_Required() As Boolean
+    Private Property _NGEPMINM1Segment_Required() As Boolean Implements _NGEPMINM1Segment.Required
         Get
             Return Me.Required
         End Get

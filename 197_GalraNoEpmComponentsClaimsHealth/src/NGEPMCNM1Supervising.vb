@@ -219,7 +219,7 @@ Public Class NGEPMCNM1Supervising
             Me.IDCode = Value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMINM1Segment_PrintSegment(ByVal sFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMINM1Segment_PrintSegment(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -229,7 +229,7 @@ Public Class NGEPMCNM1Supervising
     ''' Goes through the public Required, so setting True here also raises the parent's segment
     ''' count.
     ''' </summary>
-    Private Property _NGEPMINM1Segment_Required() As Boolean
+    Private Property _NGEPMINM1Segment_Required() As Boolean Implements _NGEPMINM1Segment.Required
         Get
             Return Me.Required
         End Get

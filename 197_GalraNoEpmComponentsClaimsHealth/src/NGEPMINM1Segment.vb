@@ -40,7 +40,7 @@ Public Class NGEPMINM1Segment
     ''' <summary>
     ''' The delimiter is ignored, and the result is empty whatever is passed.
     ''' </summary>
-    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.PrintString
+    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
             PrintString = String.Empty
         End Get

@@ -198,7 +198,7 @@ Public Class NGEPMCNM1275SvcProvNonPerson
         End Set
     End Property
 
-    Private ReadOnly Property NGEPMINM1Segment_PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.PrintString
+    Private ReadOnly Property NGEPMINM1Segment_PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
 
             ' Formatting is left to SuppressPrintFields, which receives this instance and the

@@ -216,7 +216,7 @@ Public Class NGEPMCNM1275SvcProvPerson
         End Set
     End Property
 
-    Private ReadOnly Property NGEPMINM1Segment_PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.PrintString
+    Private ReadOnly Property NGEPMINM1Segment_PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
 
             ' The shared helper does all formatting from this instance and the given delimiter.

@@ -198,7 +198,7 @@ Public Class NGEPMCNM1AttendingNonPerson
         End Set
     End Property
 
-    Private ReadOnly Property NGEPMINM1Segment_PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.PrintString
+    Private ReadOnly Property NGEPMINM1Segment_PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
 
             ' Output comes entirely from SuppressPrintFields, applied to this instance with the

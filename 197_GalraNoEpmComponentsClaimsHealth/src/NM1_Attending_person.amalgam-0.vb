@@ -229,7 +229,7 @@ Public Class NGEPMCNM1AttendingPerson
         End Set
     End Property
 
-    Private ReadOnly Property NGEPMINM1Segment_PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.PrintString
+    Private ReadOnly Property NGEPMINM1Segment_PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMINM1Segment.Item
         Get
 
             ' All formatting is delegated to SuppressPrintFields with this instance and the

@@ -713,7 +713,7 @@ Public Class NGEPMCSV3Service
     ''' Passes straight through to Required, so setting True here also increments the parent's
     ''' segment count.
     ''' </summary>
-    Private Property _NGEPMISV3Segment_Required As Boolean
+    Private Property _NGEPMISV3Segment_Required As Boolean Implements _NGEPMISV3Segment.Required
         Get
             Return Required
         End Get
@@ -784,7 +784,7 @@ Public Class NGEPMCSV3Service
     ''' Builds the text from this instance, so the interface reads in SuppressPrintFields resolve to
     ''' the members of this class.
     ''' </summary>
-    Private ReadOnly Property _NGEPMISV3Segment_Item(sFieldDelimiter As String, sSubFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMISV3Segment_Item(sFieldDelimiter As String, sSubFieldDelimiter As String) As String Implements _NGEPMISV3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
         End Get

@@ -33,4 +33,6 @@ Public Interface _NGEPMISV3Segment
     Property SV31103() As String
     Property SV31104() As String
 
+    Default ReadOnly Property Item(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String
+    Property Required() As Boolean
 End Interface

@@ -309,13 +309,13 @@ Public Class NGEPMCPERSubmitterEDIContact
 
     Private ReadOnly Property _NGEPMIPERSegment_Item(
                                 sFieldDelimiter As String
-                                ) As String
+                                ) As String Implements _NGEPMIPERSegment.PrintString
         Get
             Return modPERSegment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
     End Property
 
-    Private Property _NGEPMIPERSegment_Required() As Boolean
+    Private Property _NGEPMIPERSegment_Required() As Boolean Implements _NGEPMIPERSegment.Required
         Get
             Return Me.Required
         End Get

@@ -34,5 +34,8 @@ Public Interface _NGEPMIPERSegment
     ' O 1/1 Phone Number 
     Property PER08() As String
 
+    Default ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String
+    Property Required() As Boolean
+
 
 End Interface

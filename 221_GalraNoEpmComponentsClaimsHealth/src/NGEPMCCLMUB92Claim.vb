@@ -695,12 +695,12 @@ Public Class NGEPMCCLMUB92Claim
            End Set
        End Property
 
-	Private ReadOnly Property NGEPMICLMSegment_this(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String
+	Private ReadOnly Property NGEPMICLMSegment_this(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String Implements _NGEPMICLMSegment.OutSegString
 		Get
 			NGEPMICLMSegment_this = SuppressPrintFields(Me, sFieldDelimiter, sSubFieldDelimiter)
 		End Get
 	End Property
-	Private Property NGEPMICLMSegment_Required() As Boolean
+	Private Property NGEPMICLMSegment_Required() As Boolean Implements _NGEPMICLMSegment.Required
 		Get
 			NGEPMICLMSegment_Required = Required
 		End Get

@@ -31,7 +31,7 @@ Public Class NGEPMICLMSegment
     ''' function. Neither delimiter is read, so Nothing or any other delimiter gives the same
     ''' empty result and never throws.
     ''' </summary>
-    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As [String], ByVal sSubFieldDelimiter As [String]) As String
+    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As [String], ByVal sSubFieldDelimiter As [String]) As String Implements _NGEPMICLMSegment.OutSegString
         Get
             ' Returning a fresh String.Empty local means callers never get Nothing back, so
             ' concatenating the result needs no null check.
@@ -43,7 +43,7 @@ Public Class NGEPMICLMSegment
     ''' <summary>
     ''' Required is the only member that keeps an assigned value. It starts as False.
     ''' </summary>
-    Public Property Required As Boolean
+    Public Property Required As Boolean Implements _NGEPMICLMSegment.Required
 
 #End Region
 
@@ -292,10 +292,6 @@ Public Class NGEPMICLMSegment
 
 End Class
 
-''' <summary>
-''' The interface covers SegName and the element fields only. PrintString and Required live on
-''' the class alone, so a caller holding this interface cannot reach them.
-''' </summary>
 Public Interface _NGEPMICLMSegment
 
     ''' <summary>
@@ -355,5 +351,9 @@ Public Interface _NGEPMICLMSegment
     Property CLM19 As String
 
     Property CLM20 As String
+
+    Default ReadOnly Property OutSegString(ByVal sFieldDelimiter As String, ByVal sSubFieldDelimiter As String) As String
+
+    Property Required As Boolean
 
 End Interface

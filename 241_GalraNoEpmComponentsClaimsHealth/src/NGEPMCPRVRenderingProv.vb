@@ -14,7 +14,7 @@ Public Class NGEPMCPRVRenderingProv
     ''' Prints the fields without the segment name. With "*" this gives PE*PXC*ref, or
     ''' PE*PXC*ref**spec when a specialty is set.
     ''' </summary>
-    Private ReadOnly Property GetSuppressedSegment(ByVal sFieldDelimiter As String) As String Implements _NGEPMIPRVSegment.SuppressedSegment
+    Private ReadOnly Property GetSuppressedSegment(ByVal sFieldDelimiter As String) As String Implements _NGEPMIPRVSegment.Item
         Get
             GetSuppressedSegment = SuppressPrintFields(Me, sFieldDelimiter)
         End Get

@@ -13,7 +13,7 @@ Public Class NGEPMCPRVServiceFac
     ''' Prints the fields without the segment name. With "*" this always gives RP*PXC*ref or
     ''' RP*ZZ*ref.
     ''' </summary>
-    Private ReadOnly Property GetSuppressedSegment(ByVal sFieldDelimiter As String) As String Implements _NGEPMIPRVSegment.SuppressedSegment
+    Private ReadOnly Property GetSuppressedSegment(ByVal sFieldDelimiter As String) As String Implements _NGEPMIPRVSegment.Item
         Get
             GetSuppressedSegment = SuppressPrintFields(Me, sFieldDelimiter)
         End Get

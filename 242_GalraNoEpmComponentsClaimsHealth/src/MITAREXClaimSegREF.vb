@@ -119,7 +119,7 @@ Public Class NGEPMCREFOthPayProvID
         End Set
     End Property
 
-    Private Property _NGEPMIREFSegment_Required() As Boolean
+    Private Property _NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             _NGEPMIREFSegment_Required = Required
         End Get
@@ -237,7 +237,7 @@ Public Class NGEPMCREFOthPayPurchSvcProvID
         End Set
     End Property
 
-    Private Property _NGEPMIREFSegment_Required() As Boolean
+    Private Property _NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             _NGEPMIREFSegment_Required = Required
         End Get
@@ -357,7 +357,7 @@ Public Class NGEPMCREFOthPayRefProvID
         End Set
     End Property
 
-    Private Property _NGEPMIREFSegment_Required() As Boolean
+    Private Property _NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             _NGEPMIREFSegment_Required = Required
         End Get
@@ -464,7 +464,7 @@ Public Class NGEPMCREFOthPayRendProvSecID
         End Set
     End Property
 
-    Private Property _NGEPMIREFSegment_Required() As Boolean
+    Private Property _NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             _NGEPMIREFSegment_Required = Required
         End Get
@@ -572,7 +572,7 @@ Public Class NGEPMCREFOthPaySecID
     End Property
 
 
-    Private Property _NGEPMIREFSegment_Required() As Boolean
+    Private Property _NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             _NGEPMIREFSegment_Required = Required
         End Get

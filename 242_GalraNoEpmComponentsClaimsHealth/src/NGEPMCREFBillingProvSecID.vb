@@ -11,7 +11,7 @@ Public Class NGEPMCREFBillingProvSecID
 	Private mobjSegParent As GalraNo.Epm.Components.Claims.SegmentParent.NGEPMISegmentParent
 
 #Region " Structural usage for Logic "
-	Public Property Required() As Boolean
+	Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
 		Get
 			Required = mbRequired
 		End Get

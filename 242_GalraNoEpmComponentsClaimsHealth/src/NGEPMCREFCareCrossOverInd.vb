@@ -10,7 +10,7 @@ Public Class NGEPMCREFCareCrossOverInd
 	Private mobjSegParent As GalraNo.Epm.Components.Claims.SegmentParent.NGEPMISegmentParent
 
 #Region " Structural usage for Logic "
-	Public Property Required() As Boolean
+	Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
 		Get
 			Required = mbRequired
 		End Get

@@ -15,7 +15,7 @@ Public Class NGEPMCREFDocIDCode : Implements _NGEPMIREFSegment
   ''' Setting this to True also raises the parent's segment count, so SegmentParent must be assigned
   ''' first or the call fails on Nothing.
   ''' </summary>
-  Public Property Required() As Boolean
+  Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
     Get
       Return mbRequired
     End Get

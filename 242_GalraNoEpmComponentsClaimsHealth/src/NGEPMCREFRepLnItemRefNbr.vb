@@ -95,7 +95,7 @@ Public Class NGEPMCREFRepLnItemRefNbr
 	''' <summary>
 	''' Is the segment required?
 	''' </summary>
-	Private Property NGEPMIREFSegment_Required() As Boolean
+	Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
 		Get
 			Return Required
 		End Get

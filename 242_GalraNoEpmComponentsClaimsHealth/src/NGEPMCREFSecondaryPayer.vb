@@ -126,7 +126,7 @@ Public Class NGEPMCREFSecondaryPayer
 	''' <summary>
 	''' Is the segment required?
 	''' </summary>
-	Private Property NGEPMIREFSegment_Required() As Boolean
+	Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
 		Get
 			Return Required
 		End Get

@@ -162,7 +162,7 @@ Public Class NGEPMCREFPurchasedSvcProvSecID
     ''' This goes through the public Required so the parent's count is updated the same way
     ''' whichever path sets the flag.
     ''' </summary>
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Required
         End Get
@@ -271,7 +271,7 @@ Public Class NGEPMCREFReferral
         End Set
     End Property
 
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Required
         End Get
@@ -359,7 +359,7 @@ Public Class NGEPMCREFReferringCliaFacID
         End Set
     End Property
 
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Required
         End Get
@@ -528,7 +528,7 @@ Public Class NGEPMCREFReferringProvSecID
         End Set
     End Property
 
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Required
         End Get
@@ -688,7 +688,7 @@ Public Class NGEPMCREFRenderingProvSecID
     ''' <summary>
     ''' This delegates to the public property, so the parent increment happens on this path too.
     ''' </summary>
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Required
         End Get
@@ -777,7 +777,7 @@ Public Class NGEPMCREFRepricedClaimNbr
         End Set
     End Property
 
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Required
         End Get

@@ -23,7 +23,7 @@ Public Class NGEPMCREFPayToProv
     ''' assigned first or the call fails on Nothing. Each True assignment counts again, even if
     ''' the value was already True, and setting False does not decrement.
     ''' </summary>
-    Property Required() As Boolean
+    Property Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -205,7 +205,7 @@ Public Class NGEPMCREFPrescriptionNbr
     Private mbRequired As Boolean
     Private mobjSegParent As NGEPMISegmentParent
 
-    Property Required() As Boolean
+    Property Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -289,7 +289,7 @@ Public Class NGEPMCREFPriorAuth
     Private mbRequired As Boolean
     Private mobjSegParent As NGEPMISegmentParent
 
-    Property Required() As Boolean
+    Property Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -387,7 +387,7 @@ Public Class NGEPMCREFProcRevCode
     Private mbRequired As Boolean
     Private mobjSegParent As NGEPMISegmentParent
 
-    Property Required() As Boolean
+    Property Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -502,7 +502,7 @@ Public Class NGEPMCREFPROApproval
     Private mbRequired As Boolean
     Private mobjSegParent As NGEPMISegmentParent
 
-    Property Required() As Boolean
+    Property Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -586,7 +586,7 @@ Public Class NGEPMCREFPropClaimNbr
     Private mbRequired As Boolean
     Private mobjSegParent As NGEPMISegmentParent
 
-    Property Required() As Boolean
+    Property Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -676,7 +676,7 @@ Public Class NGEPMCREFPatSecondaryID
     ''' Same rule as the other segments: SegmentParent must be set before Required is set to
     ''' True.
     ''' </summary>
-    Property Required() As Boolean
+    Property Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get

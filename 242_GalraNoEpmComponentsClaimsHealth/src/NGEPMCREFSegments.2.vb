@@ -15,7 +15,7 @@ Public Class NGEPMCREFOthPaySuperProvID
     ''' True. Assigning False never lowers the count. SegmentParent must be set first, or a True
     ''' assignment throws NullReferenceException.
     ''' </summary>
-    Public Property Required As Boolean
+    Public Property Required As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -147,7 +147,7 @@ Public Class NGEPMCREFOthPaySvcFacLocID
     ''' Same counting rule as the other segments: every True assignment increments the parent, and
     ''' SegmentParent must already be set.
     ''' </summary>
-    Public Property Required As Boolean
+    Public Property Required As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -263,7 +263,7 @@ Public Class NGEPMCREFOthPaySvcFacProvID
     ''' Each True assignment increments the parent count, and False never decrements it.
     ''' SegmentParent must be set beforehand.
     ''' </summary>
-    Public Property Required As Boolean
+    Public Property Required As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -380,7 +380,7 @@ Public Class NGEPMCREFOtherProvSecID
     ''' Each True assignment raises the parent's segment count by one. Repeated True assignments
     ''' count repeatedly, and a missing SegmentParent throws.
     ''' </summary>
-    Public Property Required As Boolean
+    Public Property Required As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -521,7 +521,7 @@ Public Class NGEPMCREFOtherSubscriberSecID
     ''' Each True assignment increments the parent count, and False leaves it alone. SegmentParent
     ''' must be set first.
     ''' </summary>
-    Public Property Required As Boolean
+    Public Property Required As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -624,7 +624,7 @@ Public Class NGEPMCREFOxygenFlowRate
     ''' Each True assignment adds one to the parent's segment count, and SegmentParent must be set
     ''' first.
     ''' </summary>
-    Public Property Required As Boolean
+    Public Property Required As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get
@@ -705,7 +705,7 @@ Public Class NGEPMCREFPatientAcctNbr
     ''' Each True assignment adds one to the parent's segment count, and SegmentParent must be set
     ''' first.
     ''' </summary>
-    Public Property Required As Boolean
+    Public Property Required As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return mbRequired
         End Get

@@ -390,7 +390,7 @@ Public Class NGEPMCREFUPN
                 Case "VP" : Me.IDQual = NGEPMCREFSegments.REFUPNIDQual.REFUPNIDQualVendorProductNbr
                 ' Accepted and written back unchanged even though it is longer than two
                 ' characters.
-                Case "DORVILIA" : Me.IDQual = NGEPMCREFSegments.REFUPNIDQual.REFUPNIDQualDORVILIAHack
+                Case "DORVILIA" : Me.IDQual = NGEPMCREFSegments.REFUPNIDQual.REFUPNIDQualQSIHack
                 Case Else
                     Throw New ArgumentException("Unexpected value of '" & value & "' for NGEPMIREFSegment_REF01")
             End Select
@@ -400,7 +400,7 @@ Public Class NGEPMCREFUPN
             Select Case Me.IDQual
                 Case NGEPMCREFSegments.REFUPNIDQual.REFUPNIDQualProductNbr : Return "OZ"
                 Case NGEPMCREFSegments.REFUPNIDQual.REFUPNIDQualVendorProductNbr : Return "VP"
-                Case NGEPMCREFSegments.REFUPNIDQual.REFUPNIDQualDORVILIAHack : Return "DORVILIA"
+                Case NGEPMCREFSegments.REFUPNIDQual.REFUPNIDQualQSIHack : Return "DORVILIA"
                 Case Else : Return Nothing
             End Select
         End Get

@@ -16,7 +16,7 @@ Public Class NGEPMCREFOrderingProvSecID
   ''' <summary>
   ''' Marks the segment for output and reports it to the parent's segment count.
   ''' </summary>
-  Public Property Required() As Boolean
+  Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
     Get
       Return mbRequired
     End Get
@@ -188,7 +188,7 @@ Public Class MITAREXRefOriginalRef
   Private mbRequired As Boolean
   Private mobjSegParent As NGEPMISegmentParent
 
-  Public Property Required() As Boolean
+  Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
     Get
       Return mbRequired
     End Get
@@ -268,7 +268,7 @@ Public Class NGEPMCREFOthPayClaimAdjInd
   Private mbRequired As Boolean
   Private mobjSegParent As NGEPMISegmentParent
 
-  Public Property Required() As Boolean
+  Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
     Get
       Return mbRequired
     End Get
@@ -350,7 +350,7 @@ Public Class NGEPMCREFOthPayOpProvID
   Private mbRequired As Boolean
   Private mobjSegParent As NGEPMISegmentParent
 
-  Public Property Required() As Boolean
+  Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
     Get
       Return mbRequired
     End Get
@@ -499,7 +499,7 @@ Public Class NGEPMCREFOthPayOtherProv
   Private mbRequired As Boolean
   Private mobjSegParent As NGEPMISegmentParent
 
-  Public Property Required() As Boolean
+  Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
     Get
       Return mbRequired
     End Get
@@ -653,7 +653,7 @@ Public Class NGEPMCREFOthPayPatientID
   Private mbRequired As Boolean
   Private mobjSegParent As NGEPMISegmentParent
 
-  Public Property Required() As Boolean
+  Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
     Get
       Return mbRequired
     End Get
@@ -764,7 +764,7 @@ Public Class NGEPMCREFOthPayPriorAuthNbr
   Private mbRequired As Boolean
   Private mobjSegParent As NGEPMISegmentParent
 
-  Public Property Required() As Boolean
+  Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
     Get
       Return mbRequired
     End Get

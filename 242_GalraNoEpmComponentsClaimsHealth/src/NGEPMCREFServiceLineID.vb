@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports GalraNo.Epm.Components.Claims.HealthCareClaim.NGEPMCREFSegments
+Imports GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.REF.NGEPMCREFSegments
 Imports GalraNo.Epm.Components.Claims.SegmentParent
 ''' <summary>
 ''' Holds one service-line REF. REF01 is the code for IDQual, REF02 is ReferenceID, and SegName is
@@ -92,7 +92,7 @@ Public Class NGEPMCREFServiceLineID
         End Set 'Set
     End Property
 
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Me.Required
         End Get 'Get

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports GalraNo.Epm.Components.Claims.HealthCareClaim.NGEPMCREFSegments
+Imports GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.REF.NGEPMCREFSegments
 Imports GalraNo.Epm.Components.Claims.SegmentParent
 ''' <summary>
 ''' Holds one subscriber REF. It maps four qualifiers to "1W", "23", "IG" and "SY" and carries the
@@ -114,7 +114,7 @@ Public Class NGEPMCREFSubscriber
         End Set 'Set
     End Property
 
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Me.Required
         End Get 'Get

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports GalraNo.Epm.Components.Claims.HealthCareClaim.NGEPMCREFSegments
+Imports GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.REF.NGEPMCREFSegments
 Imports GalraNo.Epm.Components.Claims.SegmentParent
 ''' <summary>
 ''' Holds one supervising-provider secondary ID. Twelve qualifiers each map to a distinct
@@ -166,7 +166,7 @@ Public Class NGEPMCREFSupervisingProvSecID
         End Set 'Set
     End Property
 
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Me.Required
         End Get 'Get

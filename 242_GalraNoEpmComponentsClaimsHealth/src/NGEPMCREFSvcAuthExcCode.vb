@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports GalraNo.Epm.Components.Claims.HealthCareClaim.NGEPMCREFSegments
+Imports GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.REF.NGEPMCREFSegments
 Imports GalraNo.Epm.Components.Claims.SegmentParent
 ''' <summary>
 ''' Holds the service authorization exception REF. The qualifier is fixed at "4N", and the value is
@@ -70,19 +70,19 @@ Public Class NGEPMCREFSvcAuthExcCode
 
     Private Property NGEPMIREFSegment_REF02() As String Implements _NGEPMIREFSegment.REF02
         Get
-            ' With Option Strict Off, the enum converts to its number as text. The first member
-            ' gives "0" and the third gives "2".
+            ' With Option Strict Off, the enum converts to its number as text: ImmedCare gives
+            ' "1" and SpecialHandling gives "7".
             Return Me.ReferenceID
         End Get 'Get
         Set
-            ' Text is converted back through its number, so "1" selects the second member.
+            ' Text is converted back through its number, so "1" selects ImmedCare.
             ' Non-numeric text throws InvalidCastException. A digit past the last member is stored
             ' without complaint.
             Me.ReferenceID = Value
         End Set 'Set
     End Property
 
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Me.Required
         End Get 'Get

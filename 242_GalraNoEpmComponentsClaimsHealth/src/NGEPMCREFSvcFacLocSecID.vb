@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 Imports GalraNo.Epm.Components.Claims.SegmentParent
-Imports GalraNo.Epm.Components.Claims.HealthCareClaim.NGEPMCREFSegments
+Imports GalraNo.Epm.Components.Claims.HealthCareClaim.Segment.REF.NGEPMCREFSegments
 ''' <summary>
 ''' Holds the service facility secondary ID, the largest set: seventeen qualifiers. This file uses
 ''' Option Strict On, so every conversion in it must be explicit.
@@ -196,7 +196,7 @@ Public Class NGEPMCREFSvcFacLocSecID
         End Set 'Set
     End Property
 
-    Private Property NGEPMIREFSegment_Required() As Boolean
+    Private Property NGEPMIREFSegment_Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
             Return Me.Required
         End Get 'Get

@@ -5,7 +5,7 @@
 Public Class NGEPMIREFSegment
     Implements _NGEPMIREFSegment
 
-    Public Property Required() As Boolean
+    Public Property Required() As Boolean Implements _NGEPMIREFSegment.Required
         Get
 
         End Get

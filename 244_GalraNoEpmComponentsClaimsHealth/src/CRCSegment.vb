@@ -346,7 +346,7 @@ Public Class NGEPMCCRCEPSDTReferral
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMICRCSegment_Item(ByVal sFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMICRCSegment_Item(ByVal sFieldDelimiter As String) As String Implements _NGEPMICRCSegment.PrintString
         Get
             ' The text starts at CRC01, so the caller supplies the segment name and the
             ' terminator.
@@ -354,7 +354,7 @@ Public Class NGEPMCCRCEPSDTReferral
         End Get
     End Property
 
-    Private Property _NGEPMICRCSegment_Required() As Boolean
+    Private Property _NGEPMICRCSegment_Required() As Boolean Implements _NGEPMICRCSegment.Required
         Get
             _NGEPMICRCSegment_Required = Me.Required
         End Get
@@ -511,13 +511,13 @@ Public Class NGEPMCCRCHomebound
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMICRCSegment_Item(ByVal sFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMICRCSegment_Item(ByVal sFieldDelimiter As String) As String Implements _NGEPMICRCSegment.PrintString
         Get
             _NGEPMICRCSegment_Item = SuppressPrintFields(Me, sFieldDelimiter)
         End Get
     End Property
 
-    Private Property _NGEPMICRCSegment_Required() As Boolean
+    Private Property _NGEPMICRCSegment_Required() As Boolean Implements _NGEPMICRCSegment.Required
         Get
             _NGEPMICRCSegment_Required = Me.Required
         End Get
@@ -689,13 +689,13 @@ Public Class NGEPMCCRCHospice
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMICRCSegment_Item(ByVal sFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMICRCSegment_Item(ByVal sFieldDelimiter As String) As String Implements _NGEPMICRCSegment.PrintString
         Get
             _NGEPMICRCSegment_Item = SuppressPrintFields(Me, sFieldDelimiter)
         End Get
     End Property
 
-    Private Property _NGEPMICRCSegment_Required() As Boolean
+    Private Property _NGEPMICRCSegment_Required() As Boolean Implements _NGEPMICRCSegment.Required
         Get
             _NGEPMICRCSegment_Required = Me.Required
         End Get

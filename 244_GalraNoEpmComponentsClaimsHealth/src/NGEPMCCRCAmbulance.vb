@@ -477,7 +477,7 @@ Public Class NGEPMCCRCAmbulance
         End Set
     End Property
 
-    Private ReadOnly Property _NGEPMICRCSegment_this(ByVal sFieldDelimiter As String) As String
+    Private ReadOnly Property _NGEPMICRCSegment_this(ByVal sFieldDelimiter As String) As String Implements _NGEPMICRCSegment.PrintString
         Get
             ' The segment text comes from modCRCSegment.SuppressPrintFields, which receives this
             ' instance and the delimiter passed in. The result reflects the field values at the
@@ -486,7 +486,7 @@ Public Class NGEPMCCRCAmbulance
         End Get
     End Property
 
-    Private Property _NGEPMICRCSegment_Required() As Boolean
+    Private Property _NGEPMICRCSegment_Required() As Boolean Implements _NGEPMICRCSegment.Required
         Get
             _NGEPMICRCSegment_Required = Required
         End Get

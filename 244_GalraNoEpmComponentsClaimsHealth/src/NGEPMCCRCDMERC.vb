@@ -305,7 +305,7 @@ Public Class NGEPMCCRCDMERC
     ''' Print output is built by SuppressPrintFields from this instance and the given delimiter.
     ''' Nothing else is done to the delimiter here.
     ''' </summary>
-    Private ReadOnly Property _NGEPMICRCSegment_this(ByVal sFieldDelimiter As String) As String Implements _NGEPMICRCSegment.this
+    Private ReadOnly Property _NGEPMICRCSegment_this(ByVal sFieldDelimiter As String) As String Implements _NGEPMICRCSegment.PrintString
         Get
             _NGEPMICRCSegment_this = SuppressPrintFields(Me, sFieldDelimiter)
         End Get

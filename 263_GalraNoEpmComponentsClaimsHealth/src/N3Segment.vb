@@ -48,7 +48,7 @@ Public Class NGEPMIN3Segment
         Set(ByVal Value As Boolean)
         End Set
     End Property
-    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return ""
         End Get
@@ -150,7 +150,7 @@ Public Class NGEPMCN3BillingProvAddr
     ''' Delegates to the shared module function, so every address kind prints the same way. The
     ''' caller supplies the delimiter on each call.
     ''' </summary>
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -242,7 +242,7 @@ Public Class NGEPMCN3OrderingProvAddr
             Address2 = value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -326,7 +326,7 @@ Public Class NGEPMCN3OtherPayerAddr
             Address2 = value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -410,7 +410,7 @@ Public Class NGEPMCN3OtherSubscriberAddr
             Address2 = value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -494,7 +494,7 @@ Public Class NGEPMCN3PatientAddr
             Address2 = value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -577,7 +577,7 @@ Public Class NGEPMCN3PayerAddr
             Address2 = value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -661,7 +661,7 @@ Public Class NGEPMCN3PayToProvAddr
             Address2 = value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -745,7 +745,7 @@ Public Class NGEPMCN3RespPartyAddr
             Address2 = value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -829,7 +829,7 @@ Public Class NGEPMCN3SubscriberAddr
             Address2 = value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -911,7 +911,7 @@ Public Class NGEPMCN3SvcFacAddr
             Address2 = value
         End Set
     End Property
-    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.PrintString
+    Private ReadOnly Property _NGEPMIN3Segment_PrintString(sFieldDelimiter As String) As String Implements _NGEPMIN3Segment.Item
         Get
             Return SuppressPrintFields(Me, sFieldDelimiter)
         End Get

@@ -23,7 +23,7 @@ Public Class NGEPMIN4Segment
     ''' <summary>
     ''' The delimiter is ignored and the result is always empty.
     ''' </summary>
-    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.PrintString
+    Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
             Dim sReturn As String = String.Empty
 
@@ -229,7 +229,7 @@ Public Class NGEPMCN4BillingProvCity
     '''  as a string.
     ''' </summary>
     ''' <returns>String</returns>
-    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.PrintString
+    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
             ' Me is passed as _NGEPMIN4Segment, so the module reads the N401 to N404 mappings
             ' rather than the private fields.
@@ -393,7 +393,7 @@ Public Class NGEPMCN4OrderingProvCity
     '''  as a string.
     ''' </summary>
     ''' <returns>String</returns>
-    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.PrintString
+    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
             PrintString = modN4Segment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -559,7 +559,7 @@ Public Class NGEPMCN4OtherPayer
     '''  as a string.
     ''' </summary>
     ''' <returns>String</returns>
-    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.PrintString
+    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
             PrintString = modN4Segment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -721,7 +721,7 @@ Public Class NGEPMCN4OtherSubscriberCity
     '''  as a string.
     ''' </summary>
     ''' <returns>String</returns>
-    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.PrintString
+    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
             PrintString = modN4Segment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -879,7 +879,7 @@ Public Class NGEPMCN4PatientCity
     '''  as a string.
     ''' </summary>
     ''' <returns>String</returns>
-    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.PrintString
+    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
             PrintString = modN4Segment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -1039,7 +1039,7 @@ Public Class NGEPMCN4PayerCity
     '''  as a string.
     ''' </summary>
     ''' <returns>String</returns>
-    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.PrintString
+    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
             PrintString = modN4Segment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -1197,7 +1197,7 @@ Public Class NGEPMCN4PayToProvCity
     '''  as a string.
     ''' </summary>
     ''' <returns>String</returns>
-    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.PrintString
+    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
             PrintString = modN4Segment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
@@ -1355,7 +1355,7 @@ Public Class NGEPMCN4RespPartyCity
     '''  as a string.
     ''' </summary>
     ''' <returns>String</returns>
-    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.PrintString
+    Private ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
             PrintString = modN4Segment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
