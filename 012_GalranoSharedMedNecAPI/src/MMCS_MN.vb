@@ -378,7 +378,7 @@ ReturnPoint:
 		Dim r As DataRow
 		If (gcADO.MCSODBCStatus = MMCS_ADO.eADOStatus.eOpen) Then
 
-			tables = gcADO.MCSDBCall("SELECT name FROM sysobjects")
+			tables = gcADO.MCSRecordset("SELECT name FROM sysobjects")
 
 			DBTEST = "A list of system tables: (" + tables.Tables("table1").Rows.Count.ToString + ") " & vbCrLf
 
@@ -396,7 +396,7 @@ ReturnPoint:
 		Dim DBTEST As String = String.Empty
 		Dim r As DataRow
 		If (gcADO.MCSODBCStatus = MMCS_ADO.eADOStatus.eOpen) Then
-			tables = gcADO.MCSDBCall("SELECT name FROM sysobjects")
+			tables = gcADO.MCSRecordset("SELECT name FROM sysobjects")
 			DBTEST = "A list of system tables: (" + tables.Tables("table1").Rows.Count.ToString + ") " & vbCrLf
 			For Each r In tables.Tables("table1").Rows()
 				DBTEST += r(0).ToString + ", "

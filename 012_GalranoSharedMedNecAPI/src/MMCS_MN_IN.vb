@@ -58,7 +58,7 @@ Public Class MMCS_MN_IN
 
 
 				' And start again with the next ICD9 Code
-				sToken = Trim$(GetToken(, msDelimiter))
+				sToken = Trim$(GetToken(vbNullString, msDelimiter))
 			Loop
 		End Set
 	End Property

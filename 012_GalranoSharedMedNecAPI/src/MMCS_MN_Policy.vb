@@ -176,7 +176,7 @@ Public Class MMCS_MN_Policy
 				Do While (sToken <> vbNullString)
 					i = i + 1
 					maPolParam(i) = sToken
-					sToken = GetToken(, vbCrLf)
+					sToken = GetToken(vbNullString, vbCrLf)
 				Loop
 				mbPolParamArrayInit = True
 			End If

@@ -198,6 +198,8 @@ Partial Public Class MITAREXImages
         ListDataField
         ListFeeTicket
         ListSystem
+        ChargeEntryA
+        ChargeEntryB
         ListData = 245
         WhoWhenCloseRegA
         WhoWhenCloseRegB
