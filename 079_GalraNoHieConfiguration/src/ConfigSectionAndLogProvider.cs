@@ -13,6 +13,7 @@ using FluentMigrator.Runner.Announcers;
 using FluentMigrator.Runner.Generators.SqlServer;
 using FluentMigrator.Runner.Initialization;
 using FluentMigrator.Runner.Processors;
+using Microsoft.Extensions.DependencyInjection;
 using GalraNo.Hie.Configuration.ConfigSections.Server.Logging;
 using GalraNo.Hie.Core;
 using GalraNo.Hie.Core.Extensions;
@@ -260,24 +261,21 @@ namespace GalraNo.Hie.Configuration {
         }
 
         // migrating db
-        var runnerContext = new RunnerContext(announcer) {
-                                                           Connection = newConnectionString,
-                                                           Database = "SqlServer2008",
-                                                           Target = "GalraNo.Hie.DbLogging",
-                                                         };
-        // Zero disables the command timeout so long migrations are not cut off.
-        runnerContext.Timeout = 0; // infinite
-        var executor = new TaskExecutor(runnerContext);
-        // Applies every migration in the DbLogging assembly that is newer than what VersionInfo
-        // records. On a new database this builds the full schema, including the Log table used by
-        // the appender.
-        executor.Execute();
-      } finally {
-        // Disposing the announcer also releases the StringWriter it wraps. The progress text is
-        // never read back.
-        if (announcer != null) {
-          announcer.Dispose();
+        // A zero timeout (infinite) keeps long migrations from being cut off.
+        using (var services = new ServiceCollection().AddFluentMigratorCore()
+                 .ConfigureRunner(rb => rb.AddSqlServer2008()
+                                          .WithGlobalConnectionString(newConnectionString)
+                                          .WithGlobalCommandTimeout(TimeSpan.Zero)
+                                          .ScanIn(Assembly.Load("GalraNo.Hie.DbLogging")).For.Migrations())
+                 .BuildServiceProvider()) {
+          // Applies every migration in the DbLogging assembly that is newer than what VersionInfo
+          // records. On a new database this builds the full schema, including the Log table used by
+          // the appender.
+          services.GetRequiredService<IMigrationRunner>().MigrateUp();
         }
+      } finally {
+        // The progress text is never read back.
+        writer.Dispose();
       }
     }
 
@@ -518,8 +516,8 @@ namespace GalraNo.Hie.Configuration {
             return;
           }
           var latestVersionInAssembly =
-                                    new MigrationLoader(new MigrationConventions(), Assembly.Load("GalraNo.Hie.DbLogging"), null)
-                                      .Migrations.Max(m => m.Key);
+                                    Assembly.Load("GalraNo.Hie.DbLogging").GetTypes()
+                                      .Select(t => t.GetAttribute<MigrationAttribute>()).Where(m => m != null).Max(m => m.Version);
           adoNetSqlServerAppender.CreateDb = latestVersionInAssembly > databaseVersion;
         }
         catch (SqlException) {

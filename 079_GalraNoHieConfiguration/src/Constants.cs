@@ -1,0 +1,8 @@
+namespace GalraNo.Hie.Configuration
+{
+    public static class Constants
+    {
+        /// <summary>The appSettings key that lists (comma-separated GUIDs) the cross-branch upgrade units already run.</summary>
+        public const string CrossBranchUnitsExecutedKey = "CrossBranchUnitsExecuted";
+    }
+}
