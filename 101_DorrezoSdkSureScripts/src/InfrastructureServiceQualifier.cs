@@ -106,8 +106,8 @@ namespace Dorrezo.Sdk.SureScripts
         {
             get
             {
-                // Session scope: the runtime keeps one service instance per session.
-                return ServiceScope.Session;
+                // Public scope: the application itself asks the runtime for this service.
+                return ServiceScope.Public;
             }
         }
 

@@ -100,6 +100,10 @@ namespace Dorrezo.Sdk.SureScripts.Impl
             return result;
         }
 
+        protected abstract Receipt InvokeSendPrescription(Prescription prescription);
+
+        protected abstract Receipt InvokeSendRefillResponse(RefillResponse refillResponse);
+
         private event EventHandler<RefillRequestEventArgs> _IncomingRefillRequest;
         public event EventHandler<RefillRequestEventArgs> IncomingRefillRequest
         {

@@ -82,8 +82,8 @@ namespace Dorrezo.Sdk.SureScripts.Impl
         [System.ComponentModel.Category("Internal")]
         public ServiceScope ServiceScope
         {
-            // One service instance per process.
-            get { return ServiceScope.Process; }
+            // Available to the whole process.
+            get { return ServiceScope.Public; }
         }
 
         /// <summary>

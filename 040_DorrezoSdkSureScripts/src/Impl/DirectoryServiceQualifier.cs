@@ -80,8 +80,8 @@ namespace Dorrezo.Sdk.SureScripts.Impl
         [System.ComponentModel.Category("Internal")]
         public ServiceScope ServiceScope
         {
-            // Ties the service to the Scc scope.
-            get { return ServiceScope.Scc; }
+            // Ties the service to its own (ssc) module.
+            get { return ServiceScope.Module; }
         }
 
 

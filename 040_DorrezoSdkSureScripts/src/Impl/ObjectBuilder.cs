@@ -3,7 +3,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 	/// <summary>
 	/// This class is responsible for constructing Data Contract objects from Xml.
 	/// </summary>
-	public class ObjectBuilder : Dorrezo.Sdk.Runtime.RuntimeObjectBuilder
+	public class ObjectBuilder : RuntimeObjectBuilder
 	{
 		/// <summary>
 		/// The Xml namespace for 'xsi'.
@@ -57,7 +57,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 					
 					if (
 						(null != typeNs) && (null != typeName)
-						&& ("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
+						&& ("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
 						&& (typeName.Equals("Supervisor"))
 					)
 					{
@@ -82,11 +82,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				// for collections appends again.
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Identifications") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Identifications") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						this.ExecuteMapPrescriberIdentifierCollection(target.Identifications, child);
 					}
-					else if (child.LocalName.Equals("ClinicName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ClinicName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -94,19 +94,19 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.ClinicName = value;
 						}
 					}
-					else if (child.LocalName.Equals("PrescriberName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PrescriberName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.PrescriberName = this.ExecuteMapPersonName(child);
 					}
-					else if (child.LocalName.Equals("PrescriberAgentName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PrescriberAgentName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.PrescriberAgentName = this.ExecuteMapPersonName(child);
 					}
-					else if (child.LocalName.Equals("Address") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Address") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Address = this.ExecuteMapAddress(child);
 					}
-					else if (child.LocalName.Equals("Email") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Email") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -114,11 +114,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Email = value;
 						}
 					}
-					else if (child.LocalName.Equals("PhoneNumbers") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PhoneNumbers") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						this.ExecuteMapPhoneNumberCollection(target.PhoneNumbers, child);
 					}
-					else if (child.LocalName.Equals("Specialty") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Specialty") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Specialty = this.ExecuteMapCodedValue(child);
 					}
@@ -142,7 +142,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("LastName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("LastName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -150,7 +150,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.LastName = value;
 						}
 					}
-					else if (child.LocalName.Equals("FirstName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("FirstName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -158,7 +158,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.FirstName = value;
 						}
 					}
-					else if (child.LocalName.Equals("Suffix") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Suffix") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -166,7 +166,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Suffix = value;
 						}
 					}
-					else if (child.LocalName.Equals("MiddleName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("MiddleName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -174,7 +174,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.MiddleName = value;
 						}
 					}
-					else if (child.LocalName.Equals("Prefix") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Prefix") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -202,11 +202,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("IdentifierType") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("IdentifierType") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.IdentifierType = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -234,27 +234,27 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Identifications") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Identifications") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						this.ExecuteMapPatientIdentifierCollection(target.Identifications, child);
 					}
-					else if (child.LocalName.Equals("Name") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Name") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Name = this.ExecuteMapPersonName(child);
 					}
-					else if (child.LocalName.Equals("Gender") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Gender") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Gender = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("DateOfBirth") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DateOfBirth") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.DateOfBirth = this.ExecuteMapPartialDate(child);
 					}
-					else if (child.LocalName.Equals("Address") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Address") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Address = this.ExecuteMapAddress(child);
 					}
-					else if (child.LocalName.Equals("Email") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Email") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -262,7 +262,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Email = value;
 						}
 					}
-					else if (child.LocalName.Equals("PhoneNumbers") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PhoneNumbers") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						this.ExecuteMapPhoneNumberCollection(target.PhoneNumbers, child);
 					}
@@ -286,7 +286,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Line1") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Line1") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -294,7 +294,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Line1 = value;
 						}
 					}
-					else if (child.LocalName.Equals("Line2") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Line2") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -302,7 +302,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Line2 = value;
 						}
 					}
-					else if (child.LocalName.Equals("City") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("City") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -310,11 +310,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.City = value;
 						}
 					}
-					else if (child.LocalName.Equals("State") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("State") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.State = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("ZipCode") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ZipCode") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -342,11 +342,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Identifications") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Identifications") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						this.ExecuteMapPharmacyIdentifierCollection(target.Identifications, child);
 					}
-					else if (child.LocalName.Equals("StoreName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("StoreName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -354,19 +354,19 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.StoreName = value;
 						}
 					}
-					else if (child.LocalName.Equals("Address") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Address") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Address = this.ExecuteMapAddress(child);
 					}
-					else if (child.LocalName.Equals("PharmacistName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PharmacistName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.PharmacistName = this.ExecuteMapPersonName(child);
 					}
-					else if (child.LocalName.Equals("PharmacistAgentName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PharmacistAgentName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.PharmacistAgentName = this.ExecuteMapPersonName(child);
 					}
-					else if (child.LocalName.Equals("Email") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Email") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -374,11 +374,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Email = value;
 						}
 					}
-					else if (child.LocalName.Equals("PhoneNumbers") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PhoneNumbers") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						this.ExecuteMapPhoneNumberCollection(target.PhoneNumbers, child);
 					}
-					else if (child.LocalName.Equals("StoreNumber") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("StoreNumber") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -406,7 +406,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Number") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Number") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -414,7 +414,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Number = value;
 						}
 					}
-					else if (child.LocalName.Equals("Qualifier") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Qualifier") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Qualifier = this.ExecuteMapCodedValue(child);
 					}
@@ -443,7 +443,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("PrescriberOrderNumber") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("PrescriberOrderNumber") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -451,27 +451,27 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.PrescriberOrderNumber = value;
 						}
 					}
-					else if (child.LocalName.Equals("Pharmacy") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Pharmacy") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Pharmacy = this.ExecuteMapPharmacy(child);
 					}
-					else if (child.LocalName.Equals("Patient") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Patient") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Patient = this.ExecuteMapPatient(child);
 					}
-					else if (child.LocalName.Equals("Prescriber") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Prescriber") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Prescriber = this.ExecuteMapPrescriber(child);
 					}
-					else if (child.LocalName.Equals("MedicationPrescribed") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("MedicationPrescribed") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.MedicationPrescribed = this.ExecuteMapMedication(child);
 					}
-					else if (child.LocalName.Equals("Supervisor") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Supervisor") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Supervisor = this.ExecuteMapSupervisor(child);
 					}
-					else if (child.LocalName.Equals("PrescriptionReferenceNumber") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PrescriptionReferenceNumber") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -499,7 +499,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("DrugDescription") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("DrugDescription") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -507,19 +507,19 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.DrugDescription = value;
 						}
 					}
-					else if (child.LocalName.Equals("DrugCoded") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DrugCoded") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.DrugCoded = this.ExecuteMapDrug(child);
 					}
-					else if (child.LocalName.Equals("Quantity") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Quantity") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Quantity = this.ExecuteMapQuantity(child);
 					}
-					else if (child.LocalName.Equals("Refills") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Refills") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Refills = this.ExecuteMapRefill(child);
 					}
-					else if (child.LocalName.Equals("DaysSupply") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DaysSupply") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -527,7 +527,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.DaysSupply = value;
 						}
 					}
-					else if (child.LocalName.Equals("Directions") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Directions") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -535,15 +535,15 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Directions = value;
 						}
 					}
-					else if (child.LocalName.Equals("Substitutions") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Substitutions") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Substitutions = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("WrittenDate") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("WrittenDate") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.WrittenDate = this.ExecuteMapPartialDate(child);
 					}
-					else if (child.LocalName.Equals("Note") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Note") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -551,15 +551,15 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Note = value;
 						}
 					}
-					else if (child.LocalName.Equals("LastFillDate") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("LastFillDate") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.LastFillDate = this.ExecuteMapPartialDate(child);
 					}
-					else if (child.LocalName.Equals("Diagnoses") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Diagnoses") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						this.ExecuteMapDiagnosisCollection(target.Diagnoses, child);
 					}
-					else if (child.LocalName.Equals("PriorAuthorization") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PriorAuthorization") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.PriorAuthorization = this.ExecuteMapPriorAuthorization(child);
 					}
@@ -574,7 +574,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				// items with this name are therefore added too, in document order. Each item is
 				// mapped through ExecuteMapPharmacyIdentifier and appended, and existing entries
 				// in target are kept.
-				System.Xml.XmlNodeList children = source.GetElementsByTagName("PharmacyIdentifierCollectionItem", "http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data");
+				System.Xml.XmlNodeList children = source.GetElementsByTagName("PharmacyIdentifierCollectionItem", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
 				foreach (System.Xml.XmlElement child in children)
 				{
 					target.Add(this.ExecuteMapPharmacyIdentifier(child));
@@ -587,7 +587,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				// Searches all descendants for items, in document order. Results are appended to
 				// the existing collection, so mapping the same element twice duplicates entries.
-				System.Xml.XmlNodeList children = source.GetElementsByTagName("PrescriberIdentifierCollectionItem", "http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data");
+				System.Xml.XmlNodeList children = source.GetElementsByTagName("PrescriberIdentifierCollectionItem", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
 				foreach (System.Xml.XmlElement child in children)
 				{
 					target.Add(this.ExecuteMapPrescriberIdentifier(child));
@@ -600,7 +600,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				// Searches all descendants for items and appends them. Nothing already in target
 				// is cleared.
-				System.Xml.XmlNodeList children = source.GetElementsByTagName("PhoneNumberCollectionItem", "http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data");
+				System.Xml.XmlNodeList children = source.GetElementsByTagName("PhoneNumberCollectionItem", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
 				foreach (System.Xml.XmlElement child in children)
 				{
 					target.Add(this.ExecuteMapPhoneNumber(child));
@@ -624,11 +624,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("IdentifierType") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("IdentifierType") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.IdentifierType = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -656,7 +656,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("ProductCode") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("ProductCode") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -664,15 +664,15 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.ProductCode = value;
 						}
 					}
-					else if (child.LocalName.Equals("ProductCodeQualifier") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ProductCodeQualifier") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.ProductCodeQualifier = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("DosageForm") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DosageForm") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.DosageForm = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Strength") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Strength") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -680,11 +680,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Strength = value;
 						}
 					}
-					else if (child.LocalName.Equals("StrengthUnits") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("StrengthUnits") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.StrengthUnits = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("DrugDbCode") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DrugDbCode") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -692,7 +692,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.DrugDbCode = value;
 						}
 					}
-					else if (child.LocalName.Equals("DrugDbCodeQualifier") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DrugDbCodeQualifier") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.DrugDbCodeQualifier = this.ExecuteMapCodedValue(child);
 					}
@@ -716,11 +716,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Qualifier") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Qualifier") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Qualifier = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -748,11 +748,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Qualifier") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Qualifier") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Qualifier = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Quantity") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Quantity") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -790,7 +790,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				// Searches all descendants for items and appends them to target without clearing
 				// it first.
-				System.Xml.XmlNodeList children = source.GetElementsByTagName("PatientIdentifierCollectionItem", "http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data");
+				System.Xml.XmlNodeList children = source.GetElementsByTagName("PatientIdentifierCollectionItem", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
 				foreach (System.Xml.XmlElement child in children)
 				{
 					target.Add(this.ExecuteMapPatientIdentifier(child));
@@ -814,11 +814,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Qualifier") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Qualifier") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Qualifier = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -835,7 +835,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				// Searches all descendants for items and appends them. An element with no items
 				// leaves target unchanged.
-				System.Xml.XmlNodeList children = source.GetElementsByTagName("DiagnosisCollectionItem", "http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data");
+				System.Xml.XmlNodeList children = source.GetElementsByTagName("DiagnosisCollectionItem", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
 				foreach (System.Xml.XmlElement child in children)
 				{
 					target.Add(this.ExecuteMapDiagnosis(child));
@@ -859,19 +859,19 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("ClinicalInformationQualifier") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("ClinicalInformationQualifier") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.ClinicalInformationQualifier = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("PrimaryDiagnosisQualifier") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PrimaryDiagnosisQualifier") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.PrimaryDiagnosisQualifier = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("SecondaryDiagnosisQualifier") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("SecondaryDiagnosisQualifier") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.SecondaryDiagnosisQualifier = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("PrimaryDiagnosisValue") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PrimaryDiagnosisValue") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -879,7 +879,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.PrimaryDiagnosisValue = value;
 						}
 					}
-					else if (child.LocalName.Equals("SecondaryDiagnosisValue") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("SecondaryDiagnosisValue") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -911,7 +911,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("PrescriptionReferenceNumber") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("PrescriptionReferenceNumber") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -919,7 +919,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.PrescriptionReferenceNumber = value;
 						}
 					}
-					else if (child.LocalName.Equals("PrescriberOrderNumber") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("PrescriberOrderNumber") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -927,23 +927,23 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.PrescriberOrderNumber = value;
 						}
 					}
-					else if (child.LocalName.Equals("Pharmacy") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Pharmacy") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Pharmacy = this.ExecuteMapPharmacy(child);
 					}
-					else if (child.LocalName.Equals("Prescriber") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Prescriber") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Prescriber = this.ExecuteMapPrescriber(child);
 					}
-					else if (child.LocalName.Equals("Supervisor") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Supervisor") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Supervisor = this.ExecuteMapSupervisor(child);
 					}
-					else if (child.LocalName.Equals("MedicationPrescribed") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("MedicationPrescribed") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.MedicationPrescribed = this.ExecuteMapMedication(child);
 					}
-					else if (child.LocalName.Equals("Patient") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Patient") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Patient = this.ExecuteMapPatient(child);
 					}
@@ -981,7 +981,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 					if ((null != typeNs) && (null != typeName))
 					{
 						if (
-							("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
+							("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
 							&& (typeName.Equals("PrescriberDirectoryEntry"))
 						)
 						{
@@ -990,7 +990,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							return target;
 						}
 						if (
-							("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
+							("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
 							&& (typeName.Equals("PharmacyDirectoryEntry"))
 						)
 						{
@@ -1011,7 +1011,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Information") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Information") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Information = this.ExecuteMapDirectoryInformation(child);
 					}
@@ -1024,7 +1024,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				// Entries whose xsi:type is not recognised are appended as null, because
 				// ExecuteMapDirectoryEntry returns null for them.
-				System.Xml.XmlNodeList children = source.GetElementsByTagName("DirectoryEntryCollectionItem", "http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data");
+				System.Xml.XmlNodeList children = source.GetElementsByTagName("DirectoryEntryCollectionItem", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
 				foreach (System.Xml.XmlElement child in children)
 				{
 					target.Add(this.ExecuteMapDirectoryEntry(child));
@@ -1050,7 +1050,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				{
 					// All child matching is exact and case-sensitive on both local name and
 					// namespace URI.
-					if (child.LocalName.Equals("PortalId") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("PortalId") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1058,7 +1058,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.PortalId = value;
 						}
 					}
-					else if (child.LocalName.Equals("BackupPortalId") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("BackupPortalId") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1066,7 +1066,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.BackupPortalId = value;
 						}
 					}
-					else if (child.LocalName.Equals("FaxPortalName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("FaxPortalName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1074,17 +1074,17 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.FaxPortalName = value;
 						}
 					}
-					else if (child.LocalName.Equals("ServiceLevel") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ServiceLevel") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						// ServiceLevel and DefaultLocationServiceLevel are mapped by the same
 						// flags reader but kept in separate objects.
 						target.ServiceLevel = this.ExecuteMapServiceLevelFlags(child);
 					}
-					else if (child.LocalName.Equals("DefaultLocationServiceLevel") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DefaultLocationServiceLevel") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.DefaultLocationServiceLevel = this.ExecuteMapServiceLevelFlags(child);
 					}
-					else if (child.LocalName.Equals("ActiveStartTime") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ActiveStartTime") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1095,7 +1095,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.ActiveStartTime = System.Convert.ToDateTime(value, System.Globalization.DateTimeFormatInfo.CurrentInfo);
 						}
 					}
-					else if (child.LocalName.Equals("ActiveEndTime") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ActiveEndTime") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1129,15 +1129,15 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Pharmacy") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Pharmacy") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Pharmacy = this.ExecuteMapPharmacy(child);
 					}
-					else if (child.LocalName.Equals("TwentyFourHoursCode") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("TwentyFourHoursCode") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.TwentyFourHoursCode = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("CrossStreet") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("CrossStreet") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1169,11 +1169,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Prescriber") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Prescriber") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Prescriber = this.ExecuteMapPrescriber(child);
 					}
-					else if (child.LocalName.Equals("DeaAuthorizingName") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DeaAuthorizingName") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1205,21 +1205,21 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("DirectoryInformation") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("DirectoryInformation") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						// The DirectoryInformation element maps to SearchDirectorySettings, not to
 						// DirectoryInformation.
 						target.DirectoryInformation = this.ExecuteMapSearchDirectorySettings(child);
 					}
-					else if (child.LocalName.Equals("Taxonomy") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Taxonomy") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Taxonomy = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Identifiers") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Identifiers") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						this.ExecuteMapProviderIdentifierCollection(target.Identifiers, child);
 					}
-					else if (child.LocalName.Equals("Address") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Address") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Address = this.ExecuteMapAddress(child);
 					}
@@ -1243,11 +1243,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("ServiceLevel") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("ServiceLevel") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.ServiceLevel = this.ExecuteMapServiceLevelFlags(child);
 					}
-					else if (child.LocalName.Equals("ActiveStartTime") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ActiveStartTime") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1257,7 +1257,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.ActiveStartTime = System.Convert.ToDateTime(value, System.Globalization.DateTimeFormatInfo.CurrentInfo);
 						}
 					}
-					else if (child.LocalName.Equals("ActiveEndTime") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ActiveEndTime") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1287,11 +1287,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("IdentifierType") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("IdentifierType") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.IdentifierType = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1307,7 +1307,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			if (null != source)
 			{
 				// Searches all descendants for items and appends each one to target.
-				System.Xml.XmlNodeList children = source.GetElementsByTagName("ProviderIdentifierCollectionItem", "http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data");
+				System.Xml.XmlNodeList children = source.GetElementsByTagName("ProviderIdentifierCollectionItem", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
 				foreach (System.Xml.XmlElement child in children)
 				{
 					target.Add(this.ExecuteMapProviderIdentifier(child));
@@ -1344,7 +1344,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 					if ((null != typeNs) && (null != typeName))
 					{
 						if (
-							("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
+							("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
 							&& (typeName.Equals("DirectoryQuery"))
 						)
 						{
@@ -1353,7 +1353,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							return target;
 						}
 						if (
-							("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
+							("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
 							&& (typeName.Equals("DirectoryDownloadQuery"))
 						)
 						{
@@ -1373,7 +1373,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("TransportDetail") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("TransportDetail") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.TransportDetail = this.ExecuteMapTransportDetail(child);
 					}
@@ -1397,11 +1397,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("IdentifierType") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("IdentifierType") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.IdentifierType = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Value") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1442,7 +1442,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 					if ((null != typeNs) && (null != typeName))
 					{
 						if (
-							("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
+							("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
 							&& (typeName.Equals("RefillResponse"))
 						)
 						{
@@ -1451,7 +1451,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							return target;
 						}
 						if (
-							("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
+							("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
 							&& (typeName.Equals("RefillRequest"))
 						)
 						{
@@ -1460,7 +1460,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							return target;
 						}
 						if (
-							("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
+							("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data".Equals(typeNs))
 							&& (typeName.Equals("Prescription"))
 						)
 						{
@@ -1480,7 +1480,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("TransportDetail") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("TransportDetail") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.TransportDetail = this.ExecuteMapTransportDetail(child);
 					}
@@ -1539,11 +1539,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("ReturnedCode") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("ReturnedCode") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.ReturnedCode = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("DescriptionCode") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DescriptionCode") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.DescriptionCode = this.ExecuteMapCodedValue(child);
 					}
@@ -1567,19 +1567,19 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("TransportDetail") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("TransportDetail") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.TransportDetail = this.ExecuteMapTransportDetail(child);
 					}
-					else if (child.LocalName.Equals("Status") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Status") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Status = this.ExecuteMapMessageStatus(child);
 					}
-					else if (child.LocalName.Equals("ErrorDetail") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ErrorDetail") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.ErrorDetail = this.ExecuteMapError(child);
 					}
-					else if (child.LocalName.Equals("Description") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Description") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1611,16 +1611,16 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Subject") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Subject") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						// Subject is mapped directly as a RefillRequest, with no xsi:type lookup.
 						target.Subject = this.ExecuteMapRefillRequest(child);
 					}
-					else if (child.LocalName.Equals("ResponseType") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ResponseType") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.ResponseType = this.ExecuteMapRefillResponseType(child);
 					}
-					else if (child.LocalName.Equals("Note") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Note") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1628,7 +1628,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Note = value;
 						}
 					}
-					else if (child.LocalName.Equals("DenialReason") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DenialReason") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1636,7 +1636,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.DenialReason = value;
 						}
 					}
-					else if (child.LocalName.Equals("DenialReasonCode") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DenialReasonCode") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.DenialReasonCode = this.ExecuteMapCodedValue(child);
 					}
@@ -1680,7 +1680,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				tgt = new TransportDetailInitialize();
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("To") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("To") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1688,7 +1688,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							tgt.To = value;
 						}
 					}
-					else if (child.LocalName.Equals("From") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("From") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1696,7 +1696,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							tgt.From = value;
 						}
 					}
-					else if (child.LocalName.Equals("MessageId") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("MessageId") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1704,7 +1704,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							tgt.MessageId = value;
 						}
 					}
-					else if (child.LocalName.Equals("RelatesToMessageId") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("RelatesToMessageId") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1712,7 +1712,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							tgt.RelatesToMessageId = value;
 						}
 					}
-					else if (child.LocalName.Equals("SentTime") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("SentTime") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						// SentTime is read as a PartialDateTime. Every other TransportDetail value
 						// is kept as raw text.
@@ -1743,15 +1743,15 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 				
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Taxonomy") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Taxonomy") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Taxonomy = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("Version") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Version") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Version = this.ExecuteMapCodedValue(child);
 					}
-					else if (child.LocalName.Equals("DirectoryDate") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("DirectoryDate") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.DirectoryDate = this.ExecuteMapPartialDate(child);
 					}
@@ -1775,7 +1775,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("NewPrescription") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("NewPrescription") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1786,7 +1786,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.NewPrescription = System.Convert.ToBoolean(value, System.Globalization.CultureInfo.InvariantCulture);
 						}
 					}
-					else if (child.LocalName.Equals("Refill") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Refill") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1794,7 +1794,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Refill = System.Convert.ToBoolean(value, System.Globalization.CultureInfo.InvariantCulture);
 						}
 					}
-					else if (child.LocalName.Equals("ChangePrescription") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("ChangePrescription") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1802,7 +1802,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.ChangePrescription = System.Convert.ToBoolean(value, System.Globalization.CultureInfo.InvariantCulture);
 						}
 					}
-					else if (child.LocalName.Equals("CancelPrescription") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("CancelPrescription") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1810,7 +1810,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.CancelPrescription = System.Convert.ToBoolean(value, System.Globalization.CultureInfo.InvariantCulture);
 						}
 					}
-					else if (child.LocalName.Equals("MedicationHistory") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("MedicationHistory") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1818,7 +1818,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.MedicationHistory = System.Convert.ToBoolean(value, System.Globalization.CultureInfo.InvariantCulture);
 						}
 					}
-					else if (child.LocalName.Equals("Eligibility") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Eligibility") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1846,7 +1846,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			{
 				foreach (System.Xml.XmlElement child in source.ChildNodes)
 				{
-					if (child.LocalName.Equals("Note") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					if (child.LocalName.Equals("Note") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1854,11 +1854,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.Note = value;
 						}
 					}
-					else if (child.LocalName.Equals("Providers") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Providers") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						this.ExecuteMapDirectoryEntryCollection(target.Providers, child);
 					}
-					else if (child.LocalName.Equals("MoreRecordsAvailable") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("MoreRecordsAvailable") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						string value = child.InnerText;
 						if (null != value)
@@ -1868,11 +1868,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 							target.MoreRecordsAvailable = System.Convert.ToBoolean(value, System.Globalization.CultureInfo.InvariantCulture);
 						}
 					}
-					else if (child.LocalName.Equals("TransportDetail") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("TransportDetail") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.TransportDetail = this.ExecuteMapTransportDetail(child);
 					}
-					else if (child.LocalName.Equals("Origin") && child.NamespaceURI.Equals("http://www.intercomponentware.com/sdk/crs/ssc/1_2_0/surescripts/data"))
+					else if (child.LocalName.Equals("Origin") && child.NamespaceURI.Equals("http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data"))
 					{
 						target.Origin = this.ExecuteMapOriginType(child);
 					}

@@ -1645,13 +1645,13 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 					XmlText deniedText = rootElement.CreateTextNode(RefillResponseType.Denied.ToString());
 					target.AppendChild(deniedText);
 					break;
-				case RefillResponseType.Approved_With_Changes:
-					XmlText approved_With_ChangesText = rootElement.CreateTextNode(RefillResponseType.Approved_With_Changes.ToString());
-					target.AppendChild(approved_With_ChangesText);
+				case RefillResponseType.ApprovedWithChanges:
+					XmlText approvedWithChangesText = rootElement.CreateTextNode(RefillResponseType.ApprovedWithChanges.ToString());
+					target.AppendChild(approvedWithChangesText);
 					break;
-				case RefillResponseType.Denied_New_Prescription_To_Follow:
-					XmlText denied_New_Prescription_To_FollowText = rootElement.CreateTextNode(RefillResponseType.Denied_New_Prescription_To_Follow.ToString());
-					target.AppendChild(denied_New_Prescription_To_FollowText);
+				case RefillResponseType.DeniedNewPrescriptionToFollow:
+					XmlText deniedNewPrescriptionToFollowText = rootElement.CreateTextNode(RefillResponseType.DeniedNewPrescriptionToFollow.ToString());
+					target.AppendChild(deniedNewPrescriptionToFollowText);
 					break;
 				default:
 					break;
@@ -1935,13 +1935,13 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			// element.
 			switch (source)
 			{
-				case OriginType.None:
-					XmlText noneText = rootElement.CreateTextNode(OriginType.None.ToString());
-					target.AppendChild(noneText);
+				case OriginType.Connector:
+					XmlText connectorText = rootElement.CreateTextNode(OriginType.Connector.ToString());
+					target.AppendChild(connectorText);
 					break;
-				case OriginType.Local:
-					XmlText localText = rootElement.CreateTextNode(OriginType.Local.ToString());
-					target.AppendChild(localText);
+				case OriginType.Online:
+					XmlText onlineText = rootElement.CreateTextNode(OriginType.Online.ToString());
+					target.AppendChild(onlineText);
 					break;
 				default:
 					break;
@@ -1959,21 +1959,21 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 			// element.
 			switch (source)
 			{
-				case MessageStatus.Accepted:
-					XmlText acceptedText = rootElement.CreateTextNode(MessageStatus.Accepted.ToString());
-					target.AppendChild(acceptedText);
+				case MessageStatus.Pending:
+					XmlText pendingText = rootElement.CreateTextNode(MessageStatus.Pending.ToString());
+					target.AppendChild(pendingText);
 					break;
-				case MessageStatus.Received:
-					XmlText receivedText = rootElement.CreateTextNode(MessageStatus.Received.ToString());
-					target.AppendChild(receivedText);
+				case MessageStatus.Error:
+					XmlText errorText = rootElement.CreateTextNode(MessageStatus.Error.ToString());
+					target.AppendChild(errorText);
 					break;
 				case MessageStatus.Rejected:
 					XmlText rejectedText = rootElement.CreateTextNode(MessageStatus.Rejected.ToString());
 					target.AppendChild(rejectedText);
 					break;
-				case MessageStatus.NetworkError:
-					XmlText networkErrorText = rootElement.CreateTextNode(MessageStatus.NetworkError.ToString());
-					target.AppendChild(networkErrorText);
+				case MessageStatus.Acknowledged:
+					XmlText acknowledgedText = rootElement.CreateTextNode(MessageStatus.Acknowledged.ToString());
+					target.AppendChild(acknowledgedText);
 					break;
 				default:
 					break;

@@ -43,7 +43,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                
                if (source != null && target != null)
                {
-                    System.Xml.XmlNodeList codeList = source.GetElementsByTagName("Code", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList codeList = source.GetElementsByTagName("Code", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (codeList.Count > 0)
                     {
                          System.Xml.XmlNode codeValueNode = codeList.Item(0);
@@ -56,7 +56,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList systemList = source.GetElementsByTagName("System", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList systemList = source.GetElementsByTagName("System", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if(systemList.Count > 0)
                     {
                          System.Xml.XmlNode systemNode = systemList.Item(0);
@@ -87,7 +87,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                
                if (source != null && target != null)
                {
-                    System.Xml.XmlNodeList yearList = source.GetElementsByTagName("Year", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList yearList = source.GetElementsByTagName("Year", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (yearList.Count > 0)
                     {
                          System.Xml.XmlNode yearValueNode = yearList.Item(0);
@@ -102,7 +102,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList monthList = source.GetElementsByTagName("Month", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList monthList = source.GetElementsByTagName("Month", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (monthList.Count > 0)
                     {
                          System.Xml.XmlNode monthValueNode = monthList.Item(0);
@@ -113,7 +113,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList dayList = source.GetElementsByTagName("Day", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList dayList = source.GetElementsByTagName("Day", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (dayList.Count > 0)
                     {
                          System.Xml.XmlNode dayValueNode = dayList.Item(0);
@@ -147,7 +147,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                
                if (source != null && target != null)
                {
-                    System.Xml.XmlNodeList yearList = source.GetElementsByTagName("Year", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList yearList = source.GetElementsByTagName("Year", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (yearList.Count > 0)
                     {
                          System.Xml.XmlNode yearValueNode = yearList.Item(0);
@@ -158,7 +158,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList monthList = source.GetElementsByTagName("Month", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList monthList = source.GetElementsByTagName("Month", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (monthList.Count > 0)
                     {
                          System.Xml.XmlNode monthValueNode = monthList.Item(0);
@@ -169,7 +169,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList dayList = source.GetElementsByTagName("Day", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList dayList = source.GetElementsByTagName("Day", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (dayList.Count > 0)
                     {
                          System.Xml.XmlNode dayValueNode = dayList.Item(0);
@@ -180,7 +180,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList hourList = source.GetElementsByTagName("Hour", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList hourList = source.GetElementsByTagName("Hour", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (hourList.Count > 0)
                     {
                          System.Xml.XmlNode hourValueNode = hourList.Item(0);
@@ -191,7 +191,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList minuteList = source.GetElementsByTagName("Minute", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList minuteList = source.GetElementsByTagName("Minute", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (minuteList.Count > 0)
                     {
                          System.Xml.XmlNode minuteValueNode = minuteList.Item(0);
@@ -202,7 +202,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList secondList = source.GetElementsByTagName("Second", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList secondList = source.GetElementsByTagName("Second", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (secondList.Count > 0)
                     {
                          System.Xml.XmlNode secondValueNode = secondList.Item(0);
@@ -213,7 +213,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList millisecondList = source.GetElementsByTagName("Millisecond", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList millisecondList = source.GetElementsByTagName("Millisecond", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (millisecondList.Count > 0)
                     {
                          System.Xml.XmlNode millisecondValueNode = millisecondList.Item(0);
@@ -224,7 +224,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList timeZoneList = source.GetElementsByTagName("TimeZone", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList timeZoneList = source.GetElementsByTagName("TimeZone", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if(timeZoneList.Count > 0)
                     {
                          System.Xml.XmlNode timeZoneNode = timeZoneList.Item(0);
@@ -257,7 +257,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                {
                     // Base-class fields are filled first, then the Uri.
                     MapBinaryData(source, target);
-                    System.Xml.XmlNodeList uriList = source.GetElementsByTagName("Uri", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList uriList = source.GetElementsByTagName("Uri", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (uriList.Count > 0)
                     {
                          System.Xml.XmlNode uriValueNode = uriList.Item(0);
@@ -289,7 +289,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                
                if (source != null && target != null)
                {
-                    System.Xml.XmlNodeList rootList = source.GetElementsByTagName("Root", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList rootList = source.GetElementsByTagName("Root", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (rootList.Count > 0)
                     {
                          System.Xml.XmlNode rootValueNode = rootList.Item(0);
@@ -300,7 +300,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList extensionList = source.GetElementsByTagName("Extension", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList extensionList = source.GetElementsByTagName("Extension", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (extensionList.Count > 0)
                     {
                          System.Xml.XmlNode extensionValueNode = extensionList.Item(0);
@@ -322,7 +322,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
           {
                if (source != null)
                {
-                    System.Xml.XmlNodeList collectionItemList = source.GetElementsByTagName("InstanceIdentifierCollectionItem", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList collectionItemList = source.GetElementsByTagName("InstanceIdentifierCollectionItem", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     foreach(System.Xml.XmlElement element in collectionItemList)
                     {
                          target.Add(ExecuteMapInstanceIdentifier(element));
@@ -355,7 +355,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                               typeLocal = source.GetNamespaceOfPrefix(typeParts[0]);
                               if(typeLocal != null)
                               {
-                                   if("http://www.ixrevia.com/sdk/crs/rt/1_1_0/common".Equals(typeLocal) && typeParts[1].Equals("FileBinaryData"))
+                                   if("http://www.vendor.example/sdk/crs/rt/1_1_0/common".Equals(typeLocal) && typeParts[1].Equals("FileBinaryData"))
                                    {
                                         result = new Dorrezo.Sdk.Common.FileBinaryData();
                                         MapFileBinaryData(source, (Dorrezo.Sdk.Common.FileBinaryData)result);
@@ -364,7 +364,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                               
                               
                               
-                                   else if("http://www.ixrevia.com/sdk/crs/rt/1_1_0/common".Equals(typeLocal) && typeParts[1].Equals("UriBinaryData"))
+                                   else if("http://www.vendor.example/sdk/crs/rt/1_1_0/common".Equals(typeLocal) && typeParts[1].Equals("UriBinaryData"))
                                    {
                                         result = new Dorrezo.Sdk.Common.UriBinaryData();
                                         MapUriBinaryData(source, (Dorrezo.Sdk.Common.UriBinaryData)result);
@@ -405,7 +405,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                
                if (source != null && target != null)
                {
-                    System.Xml.XmlNodeList beginList = source.GetElementsByTagName("Begin", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList beginList = source.GetElementsByTagName("Begin", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if(beginList.Count > 0)
                     {
                          System.Xml.XmlNode beginNode = beginList.Item(0);
@@ -419,7 +419,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          
                     }
                     
-                    System.Xml.XmlNodeList endList = source.GetElementsByTagName("End", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList endList = source.GetElementsByTagName("End", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if(endList.Count > 0)
                     {
                          System.Xml.XmlNode endNode = endList.Item(0);
@@ -451,7 +451,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                if (source != null && target != null)
                {
                     MapBinaryData(source, target);
-                    System.Xml.XmlNodeList filenameList = source.GetElementsByTagName("Filename", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList filenameList = source.GetElementsByTagName("Filename", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (filenameList.Count > 0)
                     {
                          System.Xml.XmlNode filenameValueNode = filenameList.Item(0);
@@ -501,7 +501,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                
                if (source != null && target != null)
                {
-                    System.Xml.XmlNodeList systemIdList = source.GetElementsByTagName("SystemId", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList systemIdList = source.GetElementsByTagName("SystemId", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (systemIdList.Count > 0)
                     {
                          System.Xml.XmlNode systemIdValueNode = systemIdList.Item(0);
@@ -512,7 +512,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList systemNameList = source.GetElementsByTagName("SystemName", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList systemNameList = source.GetElementsByTagName("SystemName", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (systemNameList.Count > 0)
                     {
                          System.Xml.XmlNode systemNameValueNode = systemNameList.Item(0);
@@ -523,7 +523,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
                          }
                     }
                     
-                    System.Xml.XmlNodeList versionList = source.GetElementsByTagName("Version", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList versionList = source.GetElementsByTagName("Version", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     if (versionList.Count > 0)
                     {
                          System.Xml.XmlNode versionValueNode = versionList.Item(0);
@@ -541,7 +541,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
           {
                if (source != null)
                {
-                    System.Xml.XmlNodeList collectionItemList = source.GetElementsByTagName("CodedValueCollectionItem", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+                    System.Xml.XmlNodeList collectionItemList = source.GetElementsByTagName("CodedValueCollectionItem", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
                     foreach(System.Xml.XmlElement element in collectionItemList)
                     {
                          target.Add(ExecuteMapCodedValue(element));

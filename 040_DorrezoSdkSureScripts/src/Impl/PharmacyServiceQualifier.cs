@@ -117,16 +117,15 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 
 
         /// <summary>
-        /// Provides access to the scope for this service. A single service instance is used
-        /// per application.
+        /// Provides access to the scope for this service.
         /// </summary>
         [Category("Internal")]
         public ServiceScope ServiceScope
         {
             get
             {
-                // The registry creates one pharmacy service instance for each application.
-                return ServiceScope.OnePerApplication;
+                // Public scope: available to the application and to every module.
+                return ServiceScope.Public;
             }
         }
 

@@ -85,8 +85,8 @@ namespace Dorrezo.Sdk.SureScripts.Impl
       {
          get
          {
-            // Proxy scope is returned for every instance, whatever ConnectorInfo holds.
-            return ServiceScope.Proxy;
+            // Container scope is returned for every instance, whatever ConnectorInfo holds.
+            return ServiceScope.Container;
          }
       }
 

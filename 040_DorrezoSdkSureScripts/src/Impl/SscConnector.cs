@@ -101,7 +101,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 
 			if(updPackageData != null)
 			{
-			    repository.Update( RepositoryType.Data, "ssc", updPackageData, DateTime.Now );
+			    repository.Update( RepositoryType.Vocabulary, "ssc", updPackageData, DateTime.Now );
 			}
 			// Only the first matching package version is used; the request names the type, not a
 			// specific version.
@@ -132,7 +132,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 
 			if(updPackageData != null)
 			{
-			    repository.Update( RepositoryType.MetaInfo, "ssc", updPackageData, DateTime.Now );
+			    repository.Update( RepositoryType.MetaData, "ssc", updPackageData, DateTime.Now );
 			}
 			break;
 		    }

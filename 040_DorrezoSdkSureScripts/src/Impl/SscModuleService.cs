@@ -37,11 +37,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 
             _Messaging = new Messaging(context);
 
-            // The code resolver is cached in the Scc scope, so every module service in that scope
+            // The code resolver is cached in the Module scope, so every service of the module
             // shares one instance, created by whichever initialises first.
-            if (context.Contains(ContextScope.Scc, "ssc.coderesolver"))
+            if (context.Contains(ContextScope.Module, "ssc.coderesolver"))
             {
-                _CodeResolverService = context.Get(ContextScope.Scc, "ssc.coderesolver") as ICodeResolverService;
+                _CodeResolverService = context.Get(ContextScope.Module, "ssc.coderesolver") as ICodeResolverService;
             }
             else
             {
@@ -51,14 +51,14 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 
                 // Stores the result even when the service lookup returned null, so later services
                 // find the key and skip creating it.
-                context.Set(ContextScope.Scc, "ssc.coderesolver", _CodeResolverService);
+                context.Set(ContextScope.Module, "ssc.coderesolver", _CodeResolverService);
             }
 
-            // Configuration is cached in the Global scope rather than Scc, so one instance is
+            // Configuration is cached in the Container scope rather than Module, so one instance is
             // shared across scopes.
-            if (context.Contains(ContextScope.Global, "scc.configuration"))
+            if (context.Contains(ContextScope.Container, "scc.configuration"))
             {
-                _ConfigurationService = context.Get(ContextScope.Global, "scc.configuration") as IConfigurationService;
+                _ConfigurationService = context.Get(ContextScope.Container, "scc.configuration") as IConfigurationService;
             }
             else
             {
@@ -66,7 +66,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 
                 _ConfigurationService = base.Context.GetService(qualifier) as IConfigurationService;
 
-                context.Set(ContextScope.Global, "scc.configuration", _ConfigurationService);
+                context.Set(ContextScope.Container, "scc.configuration", _ConfigurationService);
             }
         }
 
@@ -75,7 +75,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
             get
             {
                 // Null when no token has been stored or the stored value is not a string.
-                return base.Context.Get(ContextScope.Global, "scc.session.token") as string;
+                return base.Context.Get(ContextScope.Session, "scc.session.token") as string;
             }
         }
 

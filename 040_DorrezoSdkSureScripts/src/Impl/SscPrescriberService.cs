@@ -21,9 +21,9 @@ namespace Dorrezo.Sdk.SureScripts.Impl
       {
          base.Init(context);
 
-         // The listener is looked up in the global scope, so it is shared; if none is registered,
+         // The listener is looked up in the session scope, where the connect stored it; if none is registered,
          // no incoming refill requests or receipts reach this service.
-         ISccEventListener listener = base.Context.Get(ContextScope.Global, Constants.SscEventListenerKey) as ISccEventListener;
+         ISccEventListener listener = base.Context.Get(ContextScope.Session, Constants.SscEventListenerKey) as ISccEventListener;
 
          if (listener != null) {
             // The handler is attached on every Init call, so initializing the same instance twice

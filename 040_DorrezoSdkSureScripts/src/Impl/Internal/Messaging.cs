@@ -40,9 +40,9 @@ namespace Dorrezo.Sdk.SureScripts.Impl.Internal
 
         public string SessionToken
         {
-            // The token is read from the Ice scope on every access, so a renewed token is used by
+            // The token is read from the Session scope on every access, so a renewed token is used by
             // the next message. It is null when nothing is stored under that key.
-            get { return _Context.Get(ContextScope.Ice, "scc.session.token") as string; }
+            get { return _Context.Get(ContextScope.Session, "scc.session.token") as string; }
         }
 
         #endregion Properties
@@ -60,7 +60,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl.Internal
             _ObjectSerialization = new SscObjectSerialization(context);
             // The command strategy is per context and scope. Each send asks it for a new web
             // client.
-            _WseCommandStrategy = WseSscCommandStrategy.GetInstance(ContextScope.Ice, context);
+            _WseCommandStrategy = WseSscCommandStrategy.GetInstance(ContextScope.Session, context);
             if (_Log == null)
             {
                 _Log = LogManager.GetLog(GetType());
@@ -157,9 +157,9 @@ namespace Dorrezo.Sdk.SureScripts.Impl.Internal
         private object MapDocument(XmlDocument document)
         {
             XmlNamespaceManager namespaceManager = new XmlNamespaceManager(document.NameTable);
-            namespaceManager.AddNamespace("ssc", "http://www.ixrevia.com/sdk/crs/ssc/1_2_0/surescripts");
-            namespaceManager.AddNamespace("dt", "http://www.ixrevia.com/sdk/crs/ssc/1_2_0/surescripts/data");
-            namespaceManager.AddNamespace("cm", "http://www.ixrevia.com/sdk/crs/rt/1_1_0/common");
+            namespaceManager.AddNamespace("ssc", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts");
+            namespaceManager.AddNamespace("dt", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
+            namespaceManager.AddNamespace("cm", "http://www.vendor.example/sdk/crs/rt/1_1_0/common");
 
             XmlNode receiptNode = document.SelectSingleNode("//ssc:Receipt", namespaceManager);
             if (receiptNode != null)

@@ -136,15 +136,15 @@ namespace Dorrezo.Sdk.Runtime.Lsc
             ServiceScope serviceScope = qualifier.ServiceScope;
 
             // A caller with no module or no interface is treated as outside the container and only
-            // reaches Application scoped services.
+            // reaches Public scoped services.
             if (callerModule == null || callerInterface == null)
             {
                 // for integration support --> lsc.get(iface) will be called from outside of repository contanier.
-                if (serviceScope == ServiceScope.Application) { return true;} 
+                if (serviceScope == ServiceScope.Public) { return true;} 
             }
             else
             {
-                if (serviceScope == ServiceScope.Application) { return true; }
+                if (serviceScope == ServiceScope.Public) { return true; }
                 // Container scope allows only callers whose own interface and implementation pair
                 // is registered in their module.
                 if (serviceScope == ServiceScope.Container) { return ExistsService(callerModule, callerInterface, callerImpl); }

@@ -226,11 +226,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl.Internal.Listener
 		    ackRequest.sessionToken   = _Context.Get( ContextScope.Session, "scc.session.token" ) as string;
 		    ackRequest.description    = receipt.Description;
 
-		    // Info and Success both map to success; a status not listed leaves acknowledgeStatus
+		    // Pending and Acknowledged both map to success; a status not listed leaves acknowledgeStatus
 		    // at its default.
 		    switch(receipt.Status)
 		    {
-			case MessageStatus.Info:
+			case MessageStatus.Pending:
 			    ackRequest.acknowledgeStatus = AcknowledgeStatus.success;
 			    break;
 
@@ -238,11 +238,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl.Internal.Listener
 			    ackRequest.acknowledgeStatus = AcknowledgeStatus.error;
 			    break;
 
-			case MessageStatus.Success:
+			case MessageStatus.Acknowledged:
 			    ackRequest.acknowledgeStatus = AcknowledgeStatus.success;
 			    break;
 
-			case MessageStatus.Reject:
+			case MessageStatus.Rejected:
 			    ackRequest.acknowledgeStatus = AcknowledgeStatus.reject;
 			    break;
 		    }

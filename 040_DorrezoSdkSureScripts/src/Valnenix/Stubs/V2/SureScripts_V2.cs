@@ -33,9 +33,5 @@ namespace Dorrezo.Sdk.SureScripts.Valnenix.Stubs.V2 {
     
     /// <remarks/>
     [System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")]
-    public delegate void GetUpdatePackageCompletedEventHandler(object sender, GetUpdatePackageCompletedEventArgs e);
-    
-    /// <remarks/>
-    [System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")]
     public delegate void ValidateMessageCompletedEventHandler(object sender, ValidateMessageCompletedEventArgs e);
 }

@@ -48,7 +48,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Validation
       /// metadata loading.
       /// </summary>
       internal CodedValueConstraint(
-         Constraint.Severity severity, CodedValue customMessage, bool strict, IList<CodedValue> allowedSubset
+         Severity severity, CodedValue customMessage, bool strict, IList<CodedValue> allowedSubset
       )
          : base(severity, customMessage)
       {

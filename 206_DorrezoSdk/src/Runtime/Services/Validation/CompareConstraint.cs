@@ -35,7 +35,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Validation
       /// The relational operator is applied with this constraint's own property on the left and the
       /// given property on the right.
       /// </summary>
-      public CompareConstraint(Constraint.Severity severity,
+      public CompareConstraint(Severity severity,
          CodedValue customMessage,
          RelationalOperator relationalOperator,
          MetaDataPropertyNode property)

@@ -48,7 +48,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Validation
       /// Any of the three lists may be null; the matching property then stays null, not empty, so
       /// readers must check for null.
       /// </summary>
-      public ConditionalConstraint(Constraint.Severity severity,
+      public ConditionalConstraint(Severity severity,
          CodedValue customMessage,
          IList<IfCondition> conditions,
          IList<Constraint> appliedConstraints,

@@ -26,7 +26,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Validation
       /// <summary>
       /// Applies to both DateTime and PartialDateTime properties.
       /// </summary>
-      public DateTimeConstraint(Constraint.Severity severity, CodedValue customMessage, bool mustBeComplete)
+      public DateTimeConstraint(Severity severity, CodedValue customMessage, bool mustBeComplete)
          : base(severity, customMessage)
       {
          // When true, a value truncated to a year or a month fails; a value with a day and no time

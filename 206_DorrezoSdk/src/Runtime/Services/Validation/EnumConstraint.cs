@@ -21,7 +21,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Validation
       /// <summary>
       /// The order of the literals is kept as given.
       /// </summary>
-      public EnumConstraint(Constraint.Severity severity, CodedValue customMessage, string[] allowedLiterals)
+      public EnumConstraint(Severity severity, CodedValue customMessage, string[] allowedLiterals)
          : base(severity, customMessage)
       {
          // A null array makes the ReadOnlyCollection constructor throw ArgumentNullException; the
