@@ -1,0 +1,52 @@
+using System;
+
+namespace GalraNo.Interfaces.Common.Remoting
+{
+    /// <summary>The database an agent works on, as shown to the consoles.</summary>
+    [Serializable]
+    public class DSNSummary
+    {
+        public DSNSummary(string dsn, string server, string database)
+        {
+            DSN = dsn;
+            Server = server;
+            Database = database;
+        }
+
+        public string DSN { get; private set; }
+        public string Server { get; private set; }
+        public string Database { get; private set; }
+    }
+
+    /// <summary>
+    /// One agent's state as the service sends it to its consoles and monitor (copied by value).
+    /// </summary>
+    [Serializable]
+    public class AgentSummary
+    {
+        public AgentSummary(string name, DSNSummary dsn, bool isRunning, bool isValid)
+        {
+            Name = name;
+            DSN = dsn;
+            IsRunning = isRunning;
+            IsValid = isValid;
+            Metrics = new AgentMetrics();
+            LastActivity = DateTime.Now;
+        }
+
+        public string Name { get; private set; }
+        public DSNSummary DSN { get; private set; }
+        public bool IsRunning { get; set; }
+        public bool IsValid { get; set; }
+        public AgentMetrics Metrics { get; set; }
+        /// <summary>When the agent last processed or queued a message.</summary>
+        public DateTime LastActivity { get; set; }
+    }
+
+    /// <summary>Callbacks of the main Rosetta service to a console.</summary>
+    public interface IRosettaClientEventHandler
+    {
+        void UpdateAgentSummary(AgentSummary agentSummary);
+        void ServiceClosing();
+    }
+}

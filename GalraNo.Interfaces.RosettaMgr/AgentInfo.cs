@@ -1,0 +1,59 @@
+using System;
+using GalraNo.Interfaces.RosettaMgr;
+
+namespace GalraNo.Interfaces.Common
+{
+    /// <summary>
+    /// What a running agent knows of itself: name, type, options and its database login. Lives in
+    /// this assembly (namespace GalraNo.Interfaces.Common, where its callers name it) because it is
+    /// built from the agent options of RosettaMgr.
+    /// </summary>
+    [Serializable]
+    public class AgentInfo
+    {
+        public delegate void StatusChangedEventHandler(object sender, EventArgs e);
+
+        public event StatusChangedEventHandler StatusChanged;
+
+        private bool running;
+
+        public AgentInfo(string name, string agentType, AgentOptions options, string dsn, string userId, string password)
+            : this(name, agentType, options, dsn, userId, password, null)
+        {
+        }
+
+        public AgentInfo(string name, string agentType, AgentOptions options, string dsn, string userId, string password, object logWriter)
+        {
+            Name = name;
+            AgentType = agentType;
+            Options = options ?? new AgentOptions();
+            DSN = dsn;
+            UserID = userId;
+            Password = password;
+            LogWriter = logWriter;
+            Metrics = new AgentMetrics();
+        }
+
+        public string Name { get; private set; }
+        public string AgentType { get; private set; }
+        public AgentOptions Options { get; private set; }
+        public string DSN { get; private set; }
+        public string UserID { get; private set; }
+        public string Password { get; private set; }
+        public object LogWriter { get; private set; }
+        public AgentMetrics Metrics { get; private set; }
+
+        /// <summary>Setting it to another value raises StatusChanged.</summary>
+        public bool IsRunning
+        {
+            get { return running; }
+            set
+            {
+                if (running == value) return;
+                running = value;
+                StatusChangedEventHandler handler = StatusChanged;
+                if (handler != null) handler(this, EventArgs.Empty);
+            }
+        }
+    }
+}
