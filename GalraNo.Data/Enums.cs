@@ -36,7 +36,7 @@ namespace GalraNo.Data
         LastCallWins = 0,
         /// <summary>Rows are written only where every column still holds the value read.</summary>
         Optimistic = 1,
-        Pessimistic = 2,
+        Pessimistic = 2, PESSIMISTIC = Pessimistic,
         Current = LastCallWins,
         Update = LastCallWins,
         ReadOnly = 3

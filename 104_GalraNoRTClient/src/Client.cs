@@ -329,16 +329,16 @@ namespace GalraNo.RT.Client
 
                     switch (globalTransaction.TransactionType)
                     {
-                        case GalraNo.RT.TransactionsObject.TransactionType.ClaimStatusResponse:
+                        case GalraNo.RT.TransactionsObject.TransactionType.Claim_Status_Response:
                             responseType = rtTransactionType.Claim_Status_Response;
                             break;
-                        case GalraNo.RT.TransactionsObject.TransactionType.EligibilityResponse:
+                        case GalraNo.RT.TransactionsObject.TransactionType.Eligibility_Response:
                             responseType = rtTransactionType.Eligibility_Response;
                             break;
-                        case GalraNo.RT.TransactionsObject.TransactionType.NewReferralResponse:
+                        case GalraNo.RT.TransactionsObject.TransactionType.New_Referral_Response:
                             responseType = rtTransactionType.New_Referral_Response;
                             break;
-                        case GalraNo.RT.TransactionsObject.TransactionType.ViewReferralResponse:
+                        case GalraNo.RT.TransactionsObject.TransactionType.View_Referral_Response:
                             responseType = rtTransactionType.View_Referral_Response;
                             break;
                     }

@@ -9,6 +9,8 @@ namespace GalraNo.RT.ErrorManager
     [ClassInterface(ClassInterfaceType.None), ComVisible(true)]
     public class ErrorObject : IExtensibleDataObject
     {
+        // Not [Serializable]: left out of the binary form, or no error list could be encoded.
+        [field: NonSerialized]
         public ExtensionDataObject ExtensionData
         {
             get;

@@ -1,8 +1,9 @@
 namespace GalraNo.RT.ErrorManager
 {
     /// <summary>
-    /// Shared error codes reported by every component of the service. No value is assigned
-    /// explicitly, so each member's number is its position in the list. Inserting, removing or
+    /// Shared error codes reported by every component of the service. No code is given a value
+    /// explicitly, so each code's number is its position in the list (the names after the last code
+    /// only stand for earlier codes). Inserting, removing or
     /// reordering a member shifts every later number. Any code that stores, logs or passes these
     /// numbers across a service boundary would then read them as a different error, so new members
     /// belong at the end only.
@@ -73,7 +74,17 @@ namespace GalraNo.RT.ErrorManager
         Error_Creating_Database,
         Too_Many_Errors_In_Batch,
         Error_Retrieving_Permissions,
-        User_Does_Not_Have_RTS_Rights
+        User_Does_Not_Have_RTS_Rights,
+
+        // Other names for the codes above, as the com client (Outbox) and the RT client use them.
+        ServerAccessFailure = Unable_To_Connect_To_RTS,
+        ServerRequestFailure = RTC_Internal_Error,
+        Internal_COM_Error = RTC_Internal_Error,
+        TxStatusCheckError = Response_Not_Available,
+        TxStatusCheckPending = Response_Not_Available,
+        TxSendEmptyStringFailure = WebService_Error,
+        TransactionSerializationFailure = Error_Encoding_Transaction_Object,
+        TransactionDeserializationFailure = Error_Decoding_Transaction_Object
 
     }
 }

@@ -28,7 +28,9 @@ namespace GalraNo.RT.ErrorManager
             Info,
             Trace,
             Warning,
-            Error
+            Error,
+            Verbose = Trace,
+            Status = Info
         }
 
         public Trace()

@@ -477,23 +477,19 @@ namespace GalraNo.RT.ComClient
 						}
 						switch (objRetTransaction.TransactionType)
 						{	
-							case TransactionType.EligibilityInquiry:
-							case TransactionType.EligibilityInquiryNew:
+							case TransactionType.Eligibility:
 								objRetTransaction.Clearinghouses[0].EligibilityResponseBatches.Append();
 								objRetTransaction.Clearinghouses[0].EligibilityResponseBatches[0].TransactionGUID = newBatchId;
 								break;
-							case TransactionType.ClaimStatus:
-							case TransactionType.ClaimStatusNew:
+							case TransactionType.Claim_Status:
 								objRetTransaction.Clearinghouses[0].ClaimStatusResponseBatches.Append();
 								objRetTransaction.Clearinghouses[0].ClaimStatusResponseBatches[0].TransactionGUID = newBatchId;
 								break;
-							case TransactionType.ReferralCertAuth:
-							case TransactionType.ReferralCertAuthNew:
+							case TransactionType.New_Referral:
 								objRetTransaction.Clearinghouses[0].NewReferralResponseBatches.Append();
 								objRetTransaction.Clearinghouses[0].NewReferralResponseBatches[0].TransactionGUID = newBatchId;
 								break;
-							case TransactionType.ReferralCertAuthGetStatus:
-							case TransactionType.ReferralCertAuthGetStatusNew:
+							case TransactionType.View_Referral:
 								objRetTransaction.Clearinghouses[0].ViewReferralResponseBatches.Append();
 								objRetTransaction.Clearinghouses[0].ViewReferralResponseBatches[0].TransactionGUID = newBatchId;
 								break;
@@ -649,26 +645,22 @@ namespace GalraNo.RT.ComClient
 						}
 						switch (objRetTransaction.TransactionType)
 						{	
-							case TransactionType.EligibilityInquiry:
-							case TransactionType.EligibilityInquiryNew:
+							case TransactionType.Eligibility:
 								objRetTransaction.Clearinghouses[0].EligibilityResponseBatches.Append();
 								objRetTransaction.Clearinghouses[0].EligibilityResponseBatches[0].TransactionGUID = newBatchId;
 								break;
 
-							case TransactionType.ClaimStatus:
-							case TransactionType.ClaimStatusNew:
+							case TransactionType.Claim_Status:
 								objRetTransaction.Clearinghouses[0].ClaimStatusResponseBatches.Append();
 								objRetTransaction.Clearinghouses[0].ClaimStatusResponseBatches[0].TransactionGUID = newBatchId;
 								break;
 
-							case TransactionType.ReferralCertAuth:
-							case TransactionType.ReferralCertAuthNew:
+							case TransactionType.New_Referral:
 								objRetTransaction.Clearinghouses[0].NewReferralResponseBatches.Append();
 								objRetTransaction.Clearinghouses[0].NewReferralResponseBatches[0].TransactionGUID = newBatchId;
 								break;
 
-							case TransactionType.ReferralCertAuthGetStatus:
-							case TransactionType.ReferralCertAuthGetStatusNew:
+							case TransactionType.View_Referral:
 								objRetTransaction.Clearinghouses[0].ViewReferralResponseBatches.Append();
 								objRetTransaction.Clearinghouses[0].ViewReferralResponseBatches[0].TransactionGUID = newBatchId;
 								break;
