@@ -71,6 +71,13 @@ namespace GalraNo.Core
             return Convert.ToInt32(Value is string ? ((string)Value).Trim() : Value, CultureInfo.InvariantCulture);
         }
 
+        public short GetInt16()
+        {
+            if (IsNull)
+                throw new FormatException("The value is null.");
+            return Convert.ToInt16(Value is string ? ((string)Value).Trim() : Value, CultureInfo.InvariantCulture);
+        }
+
         public int GetInt32Safe()
         {
             try { return IsNullOrEmpty ? 0 : GetInt32(); }

@@ -152,8 +152,12 @@ namespace GalraNo.Data
             var byName = new Dictionary<string, SmartParam>(StringComparer.OrdinalIgnoreCase);
             foreach (SmartParam sp in parameters)
                 byName[sp.BareName] = sp;
+            var bare = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            foreach (SmartParam sp in parameters)
+                if (sp.Name == sp.BareName)
+                    bare.Add(sp.BareName);
             var order = new List<string>();
-            string text = SqlText.ReplaceNamedMarkers(m_Command.CommandText, byName.ContainsKey,
+            string text = SqlText.ReplaceNamedMarkers(m_Command.CommandText, byName.ContainsKey, bare.Contains,
                 n => ProviderFactory.ParameterMarker(m_Driver, n), order);
             if (order.Count == 0)
             {

@@ -29,6 +29,15 @@ namespace GalraNo.Data
         /// </summary>
         public static string ReplaceNamedMarkers(string text, Func<string, bool> known, Func<string, string> marker, List<string> order)
         {
+            return ReplaceNamedMarkers(text, known, n => false, marker, order);
+        }
+
+        /// <summary>
+        /// As above; a parameter given without a marker (SmartParam("p1", ...), <paramref name="bare"/>)
+        /// also stands in the text as that whole word, e.g. "WHERE person_id = p1".
+        /// </summary>
+        public static string ReplaceNamedMarkers(string text, Func<string, bool> known, Func<string, bool> bare, Func<string, string> marker, List<string> order)
+        {
             var sb = new StringBuilder(text.Length);
             int i = 0;
             while (i < text.Length)
@@ -67,10 +76,33 @@ namespace GalraNo.Data
                         continue;
                     }
                 }
+                if ((char.IsLetter(c) || c == '_') && (i == 0 || !(IsWordChar(text[i - 1]) || text[i - 1] == '@' || text[i - 1] == '.' || text[i - 1] == ':')))
+                {
+                    int j = i + 1;
+                    while (j < text.Length && IsWordChar(text[j]))
+                        j++;
+                    string word = text.Substring(i, j - i);
+                    if (bare(word) && known(word))
+                    {
+                        order.Add(word);
+                        sb.Append(marker(word));
+                    }
+                    else
+                    {
+                        sb.Append(word);
+                    }
+                    i = j;
+                    continue;
+                }
                 sb.Append(c);
                 i++;
             }
             return sb.ToString();
+        }
+
+        private static bool IsWordChar(char c)
+        {
+            return char.IsLetterOrDigit(c) || c == '_' || c == '#' || c == '$';
         }
     }
 }
