@@ -28,7 +28,7 @@ Partial Public Class MITAREXComboEx
                     'A through Z number and letters
                     'Lookforward
                     For X = iIndex + 1 To .Rows.Count - 1
-                        If UCase(Chr(e.KeyCode)) = UCase(Left(.Rows(X).Cells(DATA_COL_TEXTBOX).Text, 1)) Then
+                        If UCase(Chr(e.KeyCode)) = UCase(Strings.Left(.Rows(X).Cells(DATA_COL_TEXTBOX).Text, 1)) Then
                             ' The selection is cleared first so that only the matched row stays
                             ' highlighted.
                             .Selected.Rows.Clear()
@@ -42,7 +42,7 @@ Partial Public Class MITAREXComboEx
                         If X >= .Rows.Count Then
                             Exit For
                         End If
-                        If UCase(Chr(e.KeyCode)) = UCase(Left(.Rows(X).Cells(DATA_COL_TEXTBOX).Text, 1)) Then
+                        If UCase(Chr(e.KeyCode)) = UCase(Strings.Left(.Rows(X).Cells(DATA_COL_TEXTBOX).Text, 1)) Then
                             .Selected.Rows.Clear()
                             .ActiveRow = .Rows(X)
                             e.Handled = True
@@ -278,7 +278,7 @@ Partial Public Class MITAREXComboEx
 					'A through Z number and letters
 					'Lookforward
 					For X = miCboKeyDownIndex + 1 To .Rows.Count - 1
-						If UCase(Chr(e.KeyCode)) = UCase(Left(.Rows(X).Cells(DATA_COL_TEXTBOX).Text, 1)) Then
+						If UCase(Chr(e.KeyCode)) = UCase(Strings.Left(.Rows(X).Cells(DATA_COL_TEXTBOX).Text, 1)) Then
 							.ActiveRow = .Rows(X)
 							e.Handled = True
 							Exit Sub
@@ -289,7 +289,7 @@ Partial Public Class MITAREXComboEx
 						If X >= .Rows.Count Then
 							Exit For
 						End If
-						If UCase(Chr(e.KeyCode)) = UCase(Left(.Rows(X).Cells(DATA_COL_TEXTBOX).Text, 1)) Then
+						If UCase(Chr(e.KeyCode)) = UCase(Strings.Left(.Rows(X).Cells(DATA_COL_TEXTBOX).Text, 1)) Then
 							.ActiveRow = .Rows(X)
 							e.Handled = True
 							Exit Sub

@@ -76,6 +76,23 @@ Public Class MITAREXMaskedTextBoxEx
         TitleCase
     End Enum
 
+    ''' <summary>Values of Justification: 0 = Left, 1 = Center, 2 = Right.</summary>
+    Public Enum JustificationType
+        Left
+        Center
+        Right
+    End Enum
+
+    ''' <summary>Values of the legacy Characters property.</summary>
+    Public Enum CharactersType
+        Original
+    End Enum
+
+    ''' <summary>Values of the legacy BorderEffect property.</summary>
+    Public Enum BorderEffectType
+        [Default]
+    End Enum
+
 #End Region
 
 #Region " Public Events "

@@ -736,8 +736,8 @@ Partial Public Class MITAREXSpread
     Public Property TypeEditLen() As Integer
         Get
             If GetSelectedCells().Count = 1 Then
-                If TypeOf GetSelectedCells(0).CellType Is FarPoint.Win.Spread.CellType.TextCellType Then
-                    Return DirectCast(GetSelectedCells(0).CellType, FarPoint.Win.Spread.CellType.TextCellType).MaxLength
+                If TypeOf GetSelectedCells()(0).CellType Is FarPoint.Win.Spread.CellType.TextCellType Then
+                    Return DirectCast(GetSelectedCells()(0).CellType, FarPoint.Win.Spread.CellType.TextCellType).MaxLength
                 End If
 
             End If
@@ -758,8 +758,8 @@ Partial Public Class MITAREXSpread
     Public Property TypeEditPasswordChar() As Char
         Get
             If GetSelectedCells().Count = 1 Then
-                If TypeOf GetSelectedCells(0).CellType Is FarPoint.Win.Spread.CellType.TextCellType Then
-                    Return DirectCast(GetSelectedCells(0).CellType, FarPoint.Win.Spread.CellType.TextCellType).PasswordChar
+                If TypeOf GetSelectedCells()(0).CellType Is FarPoint.Win.Spread.CellType.TextCellType Then
+                    Return DirectCast(GetSelectedCells()(0).CellType, FarPoint.Win.Spread.CellType.TextCellType).PasswordChar
                 End If
             End If
         End Get

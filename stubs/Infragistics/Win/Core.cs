@@ -1,0 +1,363 @@
+// Stand-in for the shared core of the Infragistics WinForms controls (Infragistics.Win): appearances,
+// defaultable values, and the UI element tree that each control builds from its state, passes
+// through its creation filter and paints through its draw filter.
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace Infragistics.Win
+{
+    public enum DefaultableBoolean { Default, True, False }
+    public enum Alpha { Default, UseAlphaLevel, Opaque, Transparent }
+    public enum GradientStyle { Default, None, Vertical, Horizontal, VerticalBump, GlassTop50 }
+    public enum GradientAlignment { Default, Element, Client, Form }
+    public enum HAlign { Default, Left, Center, Right }
+    public enum VAlign { Default, Top, Middle, Bottom }
+    public enum TextTrimming { Default, None, Character, Word, EllipsisCharacter, EllipsisWord, EllipsisPath }
+    public enum ScaleImage { Never, OnlyWhenNeeded, Always }
+    public enum HeaderStyle { Default, Standard, WindowsXPCommand, XPThemed }
+    public enum EmbeddableElementDisplayStyle { Default, Standard, Office2007, VisualStudio2005, WindowsVista }
+    public enum UIElementButtonStyle { Default, Button, Button3D, Flat, Borderless, Office2007ScrollbarButton }
+    public enum UIElementBorderStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised, InsetSoft, RaisedSoft, Rounded1, Rounded4 }
+    public enum ButtonDisplayStyle { Always, OnMouseEnter, OnMouseEnterAndFocus, Never }
+
+    [Flags]
+    public enum DrawPhase
+    {
+        None = 0,
+        BeforeDrawElement = 1, BeforeDrawBackColor = 2, AfterDrawBackColor = 4, BeforeDrawImageBackground = 8,
+        AfterDrawImageBackground = 16, BeforeDrawBorders = 32, AfterDrawBorders = 64, BeforeDrawForeground = 128,
+        AfterDrawForeground = 256, BeforeDrawChildElements = 512, AfterDrawChildElements = 1024, AfterDrawElement = 2048,
+    }
+
+    public struct DefaultableInteger
+    {
+        public DefaultableInteger(int value) { Value = value; IsDefault = false; }
+        public int Value { get; }
+        public bool IsDefault { get; }
+    }
+
+    public class FontData
+    {
+        public DefaultableBoolean Bold { get; set; }
+        public DefaultableBoolean Italic { get; set; }
+        public DefaultableBoolean Underline { get; set; }
+        public string Name { get; set; }
+        public float SizeInPoints { get; set; }
+        public string BoldAsString { get => Bold == DefaultableBoolean.Default ? "Default" : Bold.ToString(); set => Bold = (DefaultableBoolean)Enum.Parse(typeof(DefaultableBoolean), value, true); }
+
+        /// <summary>The font this data gives over a base font.</summary>
+        public Font Apply(Font baseFont)
+        {
+            if (baseFont == null) return null;
+            var style = baseFont.Style;
+            if (Bold == DefaultableBoolean.True) style |= FontStyle.Bold; else if (Bold == DefaultableBoolean.False) style &= ~FontStyle.Bold;
+            if (Italic == DefaultableBoolean.True) style |= FontStyle.Italic;
+            if (Underline == DefaultableBoolean.True) style |= FontStyle.Underline;
+            var name = string.IsNullOrEmpty(Name) ? baseFont.FontFamily.Name : Name;
+            var size = SizeInPoints > 0 ? SizeInPoints : baseFont.SizeInPoints;
+            return style == baseFont.Style && name == baseFont.FontFamily.Name && size == baseFont.SizeInPoints ? baseFont : new Font(name, size, style);
+        }
+    }
+
+    /// <summary>A set of colours, font and image that an element draws with.</summary>
+    public class Appearance : ICloneable
+    {
+        public Appearance() { }
+        public Appearance(string key) { Key = key; }
+        public string Key { get; set; }
+        public Color BackColor { get; set; } = Color.Empty;
+        public Color BackColor2 { get; set; } = Color.Empty;
+        public Color BackColorDisabled { get; set; } = Color.Empty;
+        public Color ForeColor { get; set; } = Color.Empty;
+        public Color ForeColorDisabled { get; set; } = Color.Empty;
+        public Color BorderColor { get; set; } = Color.Empty;
+        public Color BorderColor3DBase { get; set; } = Color.Empty;
+        public Alpha BackColorAlpha { get; set; }
+        public Alpha BorderAlpha { get; set; }
+        public short AlphaLevel { get; set; }
+        public GradientStyle BackGradientStyle { get; set; }
+        public GradientAlignment BackGradientAlignment { get; set; }
+        public TextTrimming TextTrimming { get; set; }
+        public HAlign TextHAlign { get; set; }
+        public VAlign TextVAlign { get; set; }
+        public string TextHAlignAsString { get => TextHAlign.ToString(); set => TextHAlign = (HAlign)Enum.Parse(typeof(HAlign), value, true); }
+        public HAlign ImageHAlign { get; set; }
+        public VAlign ImageVAlign { get; set; }
+        public object Image { get; set; }
+        public Image ImageBackground { get; set; }
+        public Cursor Cursor { get; set; }
+        public FontData FontData { get; } = new FontData();
+        public object Clone() => MemberwiseClone();
+
+        internal Color Back(Color fallback) => BackColor.IsEmpty ? fallback : BackColor;
+        internal Color Fore(Color fallback) => ForeColor.IsEmpty ? fallback : ForeColor;
+    }
+
+    public class AppearancesCollection : List<Appearance>
+    {
+        public Appearance this[string key] => Find(a => a.Key == key);
+        public Appearance Add(string key) { var a = new Appearance(key); Add(a); return a; }
+    }
+
+    public class UIElementsCollection : List<UIElement> { }
+
+    /// <summary>One rectangle of a control's drawing (a tab, a day, a cell...), with its children.</summary>
+    public class UIElement
+    {
+        public UIElement(UIElement parent) { Parent = parent; }
+        public UIElement Parent { get; internal set; }
+        public UIElementsCollection ChildElements { get; } = new UIElementsCollection();
+        public Rectangle Rect { get; set; }
+        public Rectangle ClipRect => Parent == null ? Rect : Rectangle.Intersect(Rect, Parent.ClipRect);
+        public Rectangle RectInsideBorders => Rect;
+        public virtual Control Control => Parent?.Control;
+        public virtual object Owner => Parent?.Owner;
+        public bool Enabled { get; set; } = true;
+        public Appearance Appearance { get; set; }
+
+        public T AddChild<T>(T child) where T : UIElement { child.Parent = this; ChildElements.Add(child); return child; }
+
+        /// <summary>The deepest element at a point.</summary>
+        public UIElement ElementFromPoint(Point point)
+        {
+            if (!Rect.Contains(point)) return null;
+            for (int i = ChildElements.Count - 1; i >= 0; i--)
+            {
+                var hit = ChildElements[i].ElementFromPoint(point);
+                if (hit != null) return hit;
+            }
+            return this;
+        }
+
+        public object GetContext(Type type)
+        {
+            for (var e = this; e != null; e = e.Parent)
+            {
+                var ctx = e.Context;
+                if (ctx != null && (type == null || type.IsInstanceOfType(ctx))) return ctx;
+            }
+            return null;
+        }
+        public object GetContext() => GetContext(null);
+        protected virtual object Context => PrimaryContext;
+        /// <summary>The object this element stands for (a header, row or cell), found again by GetContext.</summary>
+        public object PrimaryContext { get; set; }
+
+        public T GetAncestor<T>() where T : UIElement
+        {
+            for (var e = Parent; e != null; e = e.Parent) if (e is T t) return t;
+            return null;
+        }
+
+        public void Invalidate() { Control?.Invalidate(Rect); }
+
+        /// <summary>Draws the element and its children, giving the draw filter each phase it asks for.</summary>
+        internal void Draw(Graphics g, IUIElementDrawFilter filter, Font font)
+        {
+            var p = new UIElementDrawParams(this, g, font);
+            var phases = filter?.GetPhasesToFilter(ref p) ?? DrawPhase.None;
+            bool Phase(DrawPhase ph) => (phases & ph) != 0 && filter.DrawElement(ph, ref p);
+            if (Phase(DrawPhase.BeforeDrawElement)) return;
+            if (!Phase(DrawPhase.BeforeDrawBackColor)) DrawBackColor(ref p);
+            Phase(DrawPhase.AfterDrawBackColor);
+            if (!Phase(DrawPhase.BeforeDrawBorders)) DrawBorders(ref p);
+            Phase(DrawPhase.AfterDrawBorders);
+            if (!Phase(DrawPhase.BeforeDrawForeground)) DrawForeground(ref p);
+            Phase(DrawPhase.AfterDrawForeground);
+            if (!Phase(DrawPhase.BeforeDrawChildElements))
+                foreach (var c in ChildElements.ToArray()) c.Draw(g, filter, font);
+            Phase(DrawPhase.AfterDrawChildElements);
+            Phase(DrawPhase.AfterDrawElement);
+        }
+        protected virtual void DrawBackColor(ref UIElementDrawParams p)
+        {
+            if (Appearance != null && !Appearance.BackColor.IsEmpty && Appearance.BackColor.A > 0)
+                using (var b = new SolidBrush(Appearance.BackColor)) p.Graphics.FillRectangle(b, Rect);
+        }
+        protected virtual void DrawBorders(ref UIElementDrawParams p)
+        {
+            if (Appearance != null && !Appearance.BorderColor.IsEmpty && Appearance.BorderColor.A > 0)
+                using (var pen = new Pen(Appearance.BorderColor)) p.Graphics.DrawRectangle(pen, Rect.X, Rect.Y, Rect.Width - 1, Rect.Height - 1);
+        }
+        protected virtual void DrawForeground(ref UIElementDrawParams p) { }
+    }
+
+    /// <summary>The root element of a control.</summary>
+    public class ControlUIElementBase : UIElement
+    {
+        private readonly Control control;
+        public ControlUIElementBase(Control control) : base(null) { this.control = control; }
+        public override Control Control => control;
+        public override object Owner => control;
+    }
+
+    public class TextUIElement : UIElement
+    {
+        public TextUIElement(UIElement parent, string text) : base(parent) { Text = text; }
+        public string Text { get; set; }
+        public Rectangle TextArea => Rect;
+        public HAlign HAlign { get; set; } = HAlign.Center;
+        protected override void DrawForeground(ref UIElementDrawParams p)
+        {
+            var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix |
+                (HAlign == HAlign.Left ? TextFormatFlags.Left : HAlign == HAlign.Right ? TextFormatFlags.Right : TextFormatFlags.HorizontalCenter);
+            var fore = Appearance?.ForeColor ?? Color.Empty;
+            var font = Appearance?.FontData.Apply(p.Font) ?? p.Font;
+            TextRenderer.DrawText(p.Graphics, Text ?? "", font, Rect, fore.IsEmpty ? SystemColors.ControlText : fore, flags);
+        }
+    }
+
+    public class ImageUIElement : UIElement
+    {
+        public ImageUIElement(UIElement parent, Image image) : base(parent) { Image = image; }
+        public Image Image { get; set; }
+        protected override void DrawForeground(ref UIElementDrawParams p) { if (Image != null) p.Graphics.DrawImage(Image, Rect); }
+    }
+
+    [Flags]
+    public enum UIElementButtonState { Normal = 0, MouseDown = 1, MouseOver = 2, StateButtonDown = 4 }
+
+    public class ButtonUIElement : UIElement
+    {
+        public ButtonUIElement(UIElement parent) : base(parent) { }
+        public bool Pushed { get; set; }
+        public UIElementButtonState ButtonState { get; set; }
+        protected override void DrawBorders(ref UIElementDrawParams p) { ControlPaint.DrawBorder3D(p.Graphics, Rect, Pushed ? Border3DStyle.Sunken : Border3DStyle.Raised); }
+    }
+
+    public class EditorWithComboDropDownButtonUIElement : ButtonUIElement
+    {
+        public EditorWithComboDropDownButtonUIElement(UIElement parent) : base(parent) { }
+        protected override void DrawForeground(ref UIElementDrawParams p) { ControlPaint.DrawComboButton(p.Graphics, Rect, Pushed ? System.Windows.Forms.ButtonState.Pushed : System.Windows.Forms.ButtonState.Normal); }
+    }
+
+    public struct UIElementDrawParams
+    {
+        internal UIElementDrawParams(UIElement element, Graphics graphics, Font font) { Element = element; Graphics = graphics; Font = font; }
+        public UIElement Element { get; }
+        public Graphics Graphics { get; }
+        public Font Font { get; }
+        public Appearance AppearanceData => Element.Appearance ?? new Appearance();
+    }
+
+    public interface IUIElementDrawFilter
+    {
+        DrawPhase GetPhasesToFilter(ref UIElementDrawParams drawParams);
+        bool DrawElement(DrawPhase drawPhase, ref UIElementDrawParams drawParams);
+    }
+
+    public interface IUIElementCreationFilter
+    {
+        bool BeforeCreateChildElements(UIElement parent);
+        void AfterCreateChildElements(UIElement parent);
+    }
+
+    public class UIElementEventArgs : EventArgs
+    {
+        public UIElementEventArgs(UIElement element) { Element = element; }
+        public UIElement Element { get; }
+    }
+
+    public delegate void UIElementEventHandler(object sender, UIElementEventArgs e);
+
+    /// <summary>Turns the events of a control on and off.</summary>
+    public class EventManagerBase
+    {
+        public bool AllEventsEnabled { get; set; } = true;
+    }
+
+    /// <summary>
+    /// Base of the element-drawn controls: rebuilds the element tree from the control's state on each
+    /// paint (asking the creation filter before and after each element's children), draws it through the
+    /// draw filter, and raises MouseEnterElement / MouseLeaveElement as the mouse moves over it.
+    /// </summary>
+    public abstract class UltraControlBase : Control, ISupportInitialize
+    {
+        private UIElement hot;
+        private ControlUIElementBase root;
+
+        protected UltraControlBase()
+        {
+            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.UserPaint | ControlStyles.ResizeRedraw, true);
+        }
+
+        public event UIElementEventHandler MouseEnterElement;
+        public event UIElementEventHandler MouseLeaveElement;
+
+        public IUIElementDrawFilter DrawFilter { get; set; }
+        public IUIElementCreationFilter CreationFilter { get; set; }
+        public bool UseAppStyling { get; set; } = true;
+        public DefaultableBoolean UseOsThemes { get; set; }
+        public UIElementBorderStyle BorderStyle { get; set; }
+        public bool UseFlatMode { get; set; }
+        public EmbeddableElementDisplayStyle DisplayStyle { get; set; }
+        public Appearance Appearance { get; set; } = new Appearance();
+        public EventManagerBase EventManager { get; } = new EventManagerBase();
+
+        /// <summary>The root of the element tree, built from the control's current state.</summary>
+        public UIElement UIElement
+        {
+            get
+            {
+                root = CreateRootElement();
+                root.Rect = ClientRectangle;
+                root.Appearance = Appearance;
+                Create(root);
+                return root;
+            }
+        }
+
+        /// <summary>The root element of the tree (a plain control element unless the control has its own).</summary>
+        protected virtual ControlUIElementBase CreateRootElement() => new ControlUIElementBase(this);
+
+        private void Create(UIElement element)
+        {
+            if (CreationFilter != null && CreationFilter.BeforeCreateChildElements(element)) return;
+            if (element.ChildElements.Count == 0) CreateChildElements(element);
+            foreach (var c in element.ChildElements.ToArray()) Create(c);
+            CreationFilter?.AfterCreateChildElements(element);
+        }
+
+        /// <summary>Adds the children of one element (nothing for leaves).</summary>
+        protected abstract void CreateChildElements(UIElement parent);
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (!Appearance.BackColor.IsEmpty) e.Graphics.Clear(Appearance.BackColor);
+            UIElement.Draw(e.Graphics, DrawFilter, Font);
+            if (BorderStyle == UIElementBorderStyle.Solid) ControlPaint.DrawBorder(e.Graphics, ClientRectangle, SystemColors.ControlDark, ButtonBorderStyle.Solid);
+        }
+
+        protected override void OnMouseMove(MouseEventArgs e)
+        {
+            base.OnMouseMove(e);
+            var now = (root ?? UIElement).ElementFromPoint(e.Location);
+            if (now == hot) return;
+            if (hot != null) MouseLeaveElement?.Invoke(this, new UIElementEventArgs(hot));
+            hot = now;
+            if (hot != null) MouseEnterElement?.Invoke(this, new UIElementEventArgs(hot));
+        }
+
+        protected override void OnMouseLeave(EventArgs e)
+        {
+            base.OnMouseLeave(e);
+            if (hot != null) { MouseLeaveElement?.Invoke(this, new UIElementEventArgs(hot)); hot = null; }
+        }
+
+        public virtual void BeginInit() { }
+        public virtual void EndInit() { }
+    }
+}
+
+namespace Infragistics.Shared
+{
+    public class KeyedSubObjectBase
+    {
+        public string Key { get; set; }
+        public object Tag { get; set; }
+    }
+}

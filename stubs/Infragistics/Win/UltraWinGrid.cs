@@ -1,0 +1,1152 @@
+// Stand-in for Infragistics' grid (Infragistics.Win.UltraWinGrid): the layout of bands, columns and
+// settings, the rows read from the bound data (child rows under their parent through the data's
+// relations), cells that read and write the bound values, the active row and cell, the selection,
+// sorting, and the events a grid raises as rows are built, activated, selected and edited.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Data;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace Infragistics.Win.UltraWinGrid
+{
+    public enum CellClickAction { Default, Edit, RowSelect, CellSelect, EditAndSelectText }
+    public enum HeaderClickAction { Default, Select, SortSingle, SortMulti, ExternalSortSingle, ExternalSortMulti }
+    public enum ScrollBounds { ScrollToLastItem, ScrollToFill }
+    public enum ScrollStyle { Default, Immediate, Deferred }
+    public enum ViewStyleBand { Vertical, Horizontal, OutlookGroupBy }
+    public enum ViewStyle { SingleBand, MultiBand }
+    public enum EditAreaDisplayStyle { Default, DisplayText, DisplayTextAndPicture }
+    public enum AutoFitStyle { None, ResizeAllColumns, ExtendLastColumn }
+    public enum SelectType { Default, None, Single, Extended, SingleAutoDrag, ExtendedAutoDrag }
+    public enum TabNavigation { NextCell, NextControl, NextControlOnLastCell }
+    public enum Activation { AllowEdit, ActivateOnly, NoEdit, Disabled }
+    public enum GridRowType { DataRow, GroupByRow }
+    public enum Scrollbars { Default, None, Horizontal, Vertical, Both, Automatic }
+    public enum PerformAutoSizeType { None, VisibleRows, AllRowsInBand }
+    public enum AllowColSizing { Default, None, Free, Synchronized }
+    public enum RowConnectorStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised }
+    public enum ShowExpansionIndicator { Default, Always, Never, CheckOnExpand, CheckOnDisplay }
+    public enum SiblingRow { First, Last, Next, Previous }
+    public enum ChildRow { First, Last }
+    public enum UltraComboStyle { DropDown, DropDownList }
+    public enum SortIndicator { Default, None, Ascending, Descending, Disabled }
+
+    public class RowSelectedEventArgs : EventArgs
+    {
+        public RowSelectedEventArgs(UltraGridRow row) { Row = row; }
+        public UltraGridRow Row { get; }
+    }
+    public delegate void RowSelectedEventHandler(object sender, RowSelectedEventArgs e);
+
+    public class InitializeRowEventArgs : EventArgs
+    {
+        public InitializeRowEventArgs(UltraGridRow row, bool reInitialize) { Row = row; ReInitialize = reInitialize; }
+        public UltraGridRow Row { get; }
+        public bool ReInitialize { get; }
+    }
+    public delegate void InitializeRowEventHandler(object sender, InitializeRowEventArgs e);
+
+    public class AfterSelectChangeEventArgs : EventArgs
+    {
+        public AfterSelectChangeEventArgs(Type type) { Type = type; }
+        public Type Type { get; }
+    }
+    public delegate void AfterSelectChangeEventHandler(object sender, AfterSelectChangeEventArgs e);
+
+    public class CellEventArgs : EventArgs
+    {
+        public CellEventArgs(UltraGridCell cell) { Cell = cell; }
+        public UltraGridCell Cell { get; }
+    }
+    public delegate void CellEventHandler(object sender, CellEventArgs e);
+
+    /// <summary>Settings a layout gives every band's rows, cells and headers.</summary>
+    public class UltraGridOverride
+    {
+        public Appearance ActiveCellAppearance { get; set; } = new Appearance();
+        public Appearance ActiveRowAppearance { get; set; } = new Appearance();
+        public Appearance SelectedRowAppearance { get; set; } = new Appearance();
+        public Appearance HotTrackRowAppearance { get; set; } = new Appearance();
+        public Appearance HotTrackCellAppearance { get; set; } = new Appearance();
+        public Appearance CardAreaAppearance { get; set; } = new Appearance();
+        public Appearance CellAppearance { get; set; } = new Appearance();
+        public Appearance GroupByRowAppearance { get; set; } = new Appearance();
+        public Appearance HeaderAppearance { get; set; } = new Appearance();
+        public Appearance RowAppearance { get; set; } = new Appearance();
+        public Appearance TemplateAddRowAppearance { get; set; } = new Appearance();
+        public UIElementBorderStyle BorderStyleCell { get; set; }
+        public UIElementBorderStyle BorderStyleRow { get; set; }
+        public CellClickAction CellClickAction { get; set; }
+        public int CellPadding { get; set; } = -1;
+        public HeaderClickAction HeaderClickAction { get; set; }
+        public HeaderStyle HeaderStyle { get; set; }
+        public DefaultableBoolean RowSelectors { get; set; }
+        public DefaultableBoolean AllowGroupBy { get; set; }
+        public DefaultableBoolean GroupByColumnsHidden { get; set; }
+        public SelectType SelectTypeRow { get; set; }
+        public SelectType SelectTypeCell { get; set; }
+        public AllowColSizing AllowColSizing { get; set; }
+        public DefaultableBoolean CellMultiLine { get; set; }
+    }
+
+    public class GroupByBox
+    {
+        public Appearance Appearance { get; set; } = new Appearance();
+        public Appearance BandLabelAppearance { get; set; } = new Appearance();
+        public Appearance PromptAppearance { get; set; } = new Appearance();
+        public UIElementBorderStyle BorderStyle { get; set; }
+        public bool Hidden { get; set; } = true;
+    }
+
+    /// <summary>The part of the grid that scrolls its rows.</summary>
+    public class RowScrollRegion
+    {
+        private readonly UltraGridBase grid;
+        internal RowScrollRegion(UltraGridBase grid) { this.grid = grid; }
+        public Rectangle Rect => grid.ClientRectangle;
+    }
+
+    /// <summary>The settings and bands of one grid.</summary>
+    public class UltraGridLayout
+    {
+        private readonly UltraGridBase grid;
+        internal UltraGridLayout(UltraGridBase grid) { this.grid = grid; Bands = new BandsCollection(this); }
+
+        internal UltraGridBase Grid => grid;
+        public BandsCollection Bands { get; }
+        public RowsCollection Rows => grid.Rows;
+        public UltraGridOverride Override { get; } = new UltraGridOverride();
+        public GroupByBox GroupByBox { get; } = new GroupByBox();
+        public Appearance Appearance { get; set; } = new Appearance();
+        public UIElementBorderStyle BorderStyle { get; set; }
+        public DefaultableBoolean CaptionVisible { get; set; }
+        public int MaxColScrollRegions { get; set; }
+        public int MaxRowScrollRegions { get; set; }
+        public ScrollBounds ScrollBounds { get; set; }
+        public ScrollStyle ScrollStyle { get; set; }
+        public ViewStyleBand ViewStyleBand { get; set; }
+        public ViewStyle ViewStyle { get; set; } = ViewStyle.MultiBand;
+        public AutoFitStyle AutoFitStyle { get; set; }
+        public TabNavigation TabNavigation { get; set; }
+        public int InterBandSpacing { get; set; }
+        public Scrollbars Scrollbars { get; set; }
+        public RowConnectorStyle RowConnectorStyle { get; set; }
+
+        /// <summary>Widens each visible column of every band to its widest header or cell text.</summary>
+        public void PerformAutoResizeColumns(bool sizeHiddenColumns, PerformAutoSizeType type)
+        {
+            if (type == PerformAutoSizeType.None) return;
+            using (var g = grid.CreateGraphics())
+                foreach (UltraGridBand band in Bands)
+                    foreach (UltraGridColumn col in band.Columns)
+                    {
+                        if (col.Hidden && !sizeHiddenColumns) continue;
+                        int w = band.ColHeadersVisible ? (int)g.MeasureString(col.Header.Caption ?? "", grid.Font).Width : 0;
+                        foreach (var row in band.GetRowEnumerator(GridRowType.DataRow).Cast<UltraGridRow>())
+                            w = Math.Max(w, (int)g.MeasureString(row.Cells[col].Text, grid.Font).Width);
+                        col.Width = w + 6;
+                    }
+        }
+    }
+
+    public class BandEnumerator : IEnumerator
+    {
+        private readonly List<UltraGridBand> bands;
+        private int index = -1;
+        internal BandEnumerator(List<UltraGridBand> bands) { this.bands = bands; }
+        public UltraGridBand Current => bands[index];
+        object IEnumerator.Current => Current;
+        public bool MoveNext() => ++index < bands.Count;
+        public void Reset() { index = -1; }
+    }
+
+    /// <summary>The bands of a layout, band 0 first and each child band after its parent.</summary>
+    public class BandsCollection : IEnumerable
+    {
+        private readonly UltraGridLayout layout;
+        internal readonly List<UltraGridBand> List = new List<UltraGridBand>();
+        internal BandsCollection(UltraGridLayout layout) { this.layout = layout; }
+
+        private List<UltraGridBand> Synced { get { layout.Grid.SyncBands(); return List; } }
+        public int Count => Synced.Count;
+        public UltraGridBand this[int index] => Synced[index];
+        public UltraGridBand this[string key] => Synced.FirstOrDefault(b => b.Key == key) ?? throw new ArgumentException("Key not found: " + key);
+        public bool Exists(string key) => Synced.Any(b => b.Key == key);
+        public BandEnumerator GetEnumerator() => new BandEnumerator(Synced.ToList());
+        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+    }
+
+    public class ColumnHeader
+    {
+        internal ColumnHeader(UltraGridColumn column) { Column = column; }
+        public UltraGridColumn Column { get; }
+        public string Caption { get; set; }
+        public Appearance Appearance { get; set; } = new Appearance();
+        public int VisiblePosition { get; set; }
+    }
+
+    public class HeaderBase
+    {
+        public string Caption { get; set; }
+    }
+
+    public class UltraGridColumn
+    {
+        internal UltraGridColumn(UltraGridBand band, string key, Type dataType, bool bound)
+        {
+            Band = band; Key = key; DataType = dataType ?? typeof(object); IsBound = bound;
+            Header = new ColumnHeader(this) { Caption = key };
+        }
+        public UltraGridBand Band { get; }
+        public string Key { get; }
+        public Type DataType { get; set; }
+        public bool IsBound { get; }
+        public int Index => Band.Columns.IndexOf(this);
+        public ColumnHeader Header { get; }
+        public bool Hidden { get; set; }
+        public int Width { get; set; } = 100;
+        public Appearance CellAppearance { get; set; } = new Appearance();
+        public Activation CellActivation { get; set; }
+        public string Format { get; set; }
+        public SortIndicator SortIndicator { get; set; }
+        public DefaultableBoolean CellMultiLine { get; set; }
+        /// <summary>Compares two cells when the band is sorted on this column.</summary>
+        public IComparer SortComparer { get; set; }
+
+        /// <summary>Widens the column to its widest header or cell text.</summary>
+        public void PerformAutoResize()
+        {
+            var grid = Band.Layout.Grid;
+            using (var g = grid.CreateGraphics())
+            {
+                int w = Band.ColHeadersVisible ? (int)g.MeasureString(Header.Caption ?? "", grid.Font).Width : 0;
+                foreach (var row in Band.GetRowEnumerator(GridRowType.DataRow).Cast<UltraGridRow>())
+                    w = Math.Max(w, (int)g.MeasureString(row.Cells[this].Text, grid.Font).Width);
+                Width = w + 6;
+            }
+        }
+    }
+
+    /// <summary>The columns of a band: the bound ones from the data, then any added unbound.</summary>
+    public class ColumnsCollection : IEnumerable<UltraGridColumn>
+    {
+        private readonly UltraGridBand band;
+        internal readonly List<UltraGridColumn> List = new List<UltraGridColumn>();
+        internal ColumnsCollection(UltraGridBand band) { this.band = band; }
+
+        public int Count => List.Count;
+        public UltraGridColumn this[int index] => List[index];
+        public UltraGridColumn this[string key] => List.FirstOrDefault(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase)) ?? throw new ArgumentException("Key not found: " + key, nameof(key));
+        public UltraGridColumn this[UltraGridColumn column] => column;
+        public bool Exists(string key) => List.Any(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase));
+        public int IndexOf(UltraGridColumn column) => List.IndexOf(column);
+        public UltraGridColumn Add(string key) { var c = new UltraGridColumn(band, key, typeof(object), false); List.Add(c); return c; }
+        public void ClearUnbound() { List.RemoveAll(c => !c.IsBound); }
+        public IEnumerator<UltraGridColumn> GetEnumerator() => List.GetEnumerator();
+        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+    }
+
+    public class SortedColumnsCollection : IEnumerable<UltraGridColumn>
+    {
+        private readonly UltraGridBand band;
+        internal readonly List<UltraGridColumn> List = new List<UltraGridColumn>();
+        internal SortedColumnsCollection(UltraGridBand band) { this.band = band; }
+        public int Count => List.Count;
+        public UltraGridColumn this[int index] => List[index];
+        public int Add(UltraGridColumn column, bool descending)
+        {
+            column.SortIndicator = descending ? SortIndicator.Descending : SortIndicator.Ascending;
+            if (!List.Contains(column)) List.Add(column);
+            band.Layout.Grid.DataChanged();
+            return List.IndexOf(column);
+        }
+        public void Clear()
+        {
+            foreach (var c in List) c.SortIndicator = SortIndicator.None;
+            List.Clear();
+            band.Layout.Grid.DataChanged();
+        }
+        public IEnumerator<UltraGridColumn> GetEnumerator() => List.GetEnumerator();
+        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+    }
+
+    /// <summary>One level of the data: its columns, settings and the rows read from it.</summary>
+    public class UltraGridBand
+    {
+        internal BandBinding Binding;
+        internal readonly Dictionary<object, UltraGridRow> RowCache = new Dictionary<object, UltraGridRow>();
+
+        internal UltraGridBand(UltraGridLayout layout, UltraGridBand parent, BandBinding binding)
+        {
+            Layout = layout; ParentBand = parent; Binding = binding;
+            Columns = new ColumnsCollection(this);
+            SortedColumns = new SortedColumnsCollection(this);
+        }
+
+        public UltraGridLayout Layout { get; }
+        public UltraGridBand ParentBand { get; }
+        public string Key => Binding?.Key ?? "";
+        public int Index => Layout.Bands.List.IndexOf(this);
+        public ColumnsCollection Columns { get; }
+        public SortedColumnsCollection SortedColumns { get; }
+        public bool ColHeadersVisible { get; set; } = true;
+        public bool HeaderVisible { get; set; }
+        public bool Hidden { get; set; }
+        public int Indentation { get; set; } = -1;
+        public int MaxRows { get; set; }
+        public UltraGridOverride Override { get; } = new UltraGridOverride();
+        public bool GroupHeadersVisible { get; set; } = true;
+
+        /// <summary>Adds a row to the band's data (under the active row's parent for a child band) and makes it active.</summary>
+        public UltraGridRow AddNew()
+        {
+            var grid = Layout.Grid;
+            UltraGridRow parent = null;
+            if (ParentBand != null)
+            {
+                for (var r = grid.ActiveRowInternal; r != null; r = r.ParentRow) if (r.Band == ParentBand) { parent = r; break; }
+                if (parent == null) throw new InvalidOperationException("A child band's row needs an active parent row.");
+            }
+            var item = Binding.AddNew(parent?.ListObject);
+            grid.DataChanged();
+            var rows = parent == null ? grid.Rows : parent.ChildBands.List.First(c => c.Band == this).Rows;
+            var row = rows.Ensure().FirstOrDefault(r => Equals(Binding.Identity(r.ListObject), Binding.Identity(item)));
+            if (parent != null) parent.Expanded = true;
+            if (row != null) row.Activate();
+            return row;
+        }
+        internal int Depth => ParentBand == null ? 0 : ParentBand.Depth + 1;
+        internal IEnumerable<UltraGridBand> ChildBandsOf => Layout.Bands.List.Where(b => b.ParentBand == this);
+
+        /// <summary>Every row of this band, under whichever parent.</summary>
+        public IEnumerable GetRowEnumerator(GridRowType type)
+        {
+            if (type != GridRowType.DataRow) return Enumerable.Empty<UltraGridRow>();
+            return AllRows(Layout.Grid.Rows).ToList();
+        }
+
+        private IEnumerable<UltraGridRow> AllRows(RowsCollection rows)
+        {
+            foreach (UltraGridRow r in rows)
+            {
+                if (r.Band == this) yield return r;
+                else if (r.ChildBands != null && Depth > r.Band.Depth)
+                    foreach (UltraGridChildBand cb in r.ChildBands.List)
+                        foreach (var x in AllRows(cb.Rows)) yield return x;
+            }
+        }
+    }
+
+    public class RowEnumerator : IEnumerator
+    {
+        private readonly List<UltraGridRow> rows;
+        private int index = -1;
+        internal RowEnumerator(List<UltraGridRow> rows) { this.rows = rows; }
+        public UltraGridRow Current => rows[index];
+        object IEnumerator.Current => Current;
+        public bool MoveNext() => ++index < rows.Count;
+        public void Reset() { index = -1; }
+    }
+
+    /// <summary>
+    /// The rows of one band under one parent (or the top band), read again from the data whenever it
+    /// has changed. A row keeps its object (and so its selection, settings and Tag) while its data row stays.
+    /// </summary>
+    public class RowsCollection : IEnumerable
+    {
+        private readonly UltraGridBase grid;
+        private readonly UltraGridRow parentRow;
+        private UltraGridBand band;
+        private List<UltraGridRow> list = new List<UltraGridRow>();
+        private int builtVersion = -1;
+
+        internal RowsCollection(UltraGridBase grid, UltraGridBand band, UltraGridRow parentRow)
+        {
+            this.grid = grid; this.band = band; this.parentRow = parentRow;
+        }
+
+        public UltraGridBand Band { get { Ensure(); return band; } }
+        public UltraGridRow ParentRow => parentRow;
+        public int Count => Ensure().Count;
+        public UltraGridRow this[int index] => Ensure()[index];
+        public RowEnumerator GetEnumerator() => new RowEnumerator(Ensure().ToList());
+        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+
+        /// <summary>Expands every row (and, when recursive, every row below it).</summary>
+        public void ExpandAll(bool recursive)
+        {
+            foreach (var r in Ensure())
+            {
+                r.Expanded = true;
+                if (recursive && r.ChildBands != null)
+                    foreach (UltraGridChildBand cb in r.ChildBands.List) cb.Rows.ExpandAll(true);
+            }
+            grid.Invalidate();
+        }
+
+        internal List<UltraGridRow> Ensure()
+        {
+            if (parentRow == null)
+            {
+                grid.SyncBands();
+                var top = grid.DisplayLayout.Bands.List.FirstOrDefault();
+                if (top != band) { band = top; builtVersion = -1; }
+            }
+            if (band?.Binding == null) { list.Clear(); return list; }
+            if (builtVersion == grid.Version) return list;
+            builtVersion = grid.Version;
+
+            var created = new List<UltraGridRow>();
+            var rows = new List<UltraGridRow>();
+            foreach (var item in band.Binding.Items(parentRow?.ListObject))
+            {
+                var id = band.Binding.Identity(item);
+                if (!band.RowCache.TryGetValue(id, out var row))
+                {
+                    row = new UltraGridRow(grid, band, parentRow);
+                    band.RowCache[id] = row;
+                    created.Add(row);
+                }
+                row.ListObject = item;
+                row.ParentCollection = this;
+                rows.Add(row);
+            }
+            if (band.SortedColumns.Count > 0)
+            {
+                var keys = band.SortedColumns.List.ToList();
+                rows = rows.Select((r, i) => (r, i)).OrderBy(t => t, Comparer<(UltraGridRow r, int i)>.Create((a, b) =>
+                {
+                    foreach (var c in keys)
+                    {
+                        int cmp = c.SortComparer != null ? c.SortComparer.Compare(a.r.Cells[c], b.r.Cells[c]) : CompareValues(a.r.Cells[c].Value, b.r.Cells[c].Value);
+                        if (c.SortIndicator == SortIndicator.Descending) cmp = -cmp;
+                        if (cmp != 0) return cmp;
+                    }
+                    return a.i.CompareTo(b.i);
+                })).Select(t => t.r).ToList();
+            }
+            if (band.MaxRows > 0 && rows.Count > band.MaxRows) rows = rows.Take(band.MaxRows).ToList();
+            foreach (var gone in list.Except(rows)) grid.RowRemoved(gone);
+            list = rows;
+            foreach (var r in created) grid.OnInitializeRow(new InitializeRowEventArgs(r, false));
+            return list;
+        }
+
+        private static int CompareValues(object a, object b)
+        {
+            if (a == null || a is DBNull) return b == null || b is DBNull ? 0 : -1;
+            if (b == null || b is DBNull) return 1;
+            if (a is string sa && b is string sb) return string.Compare(sa, sb, StringComparison.CurrentCultureIgnoreCase);
+            if (a is IComparable ca && a.GetType() == b.GetType()) return ca.CompareTo(b);
+            return string.Compare(a.ToString(), b.ToString(), StringComparison.CurrentCultureIgnoreCase);
+        }
+    }
+
+    /// <summary>The rows of one child band under one parent row.</summary>
+    public class UltraGridChildBand
+    {
+        internal UltraGridChildBand(UltraGridBase grid, UltraGridBand band, UltraGridRow parent)
+        {
+            Band = band; ParentRow = parent; Rows = new RowsCollection(grid, band, parent);
+        }
+        public UltraGridBand Band { get; }
+        public UltraGridRow ParentRow { get; }
+        public RowsCollection Rows { get; }
+        public string Key => Band.Key;
+    }
+
+    public class ChildBandsCollection : IEnumerable
+    {
+        internal readonly List<UltraGridChildBand> List;
+        internal ChildBandsCollection(List<UltraGridChildBand> list) { List = list; }
+        public int Count => List.Count;
+        public UltraGridChildBand this[int index] => List[index];
+        public UltraGridChildBand this[string key] => List.First(c => c.Key == key);
+        public IEnumerator GetEnumerator() => List.GetEnumerator();
+    }
+
+    /// <summary>One row of data in the grid.</summary>
+    public class UltraGridRow
+    {
+        private readonly UltraGridBase grid;
+        private CellsCollection cells;
+        private ChildBandsCollection childBands;
+        private Appearance appearance;
+        private bool selected;
+
+        internal UltraGridRow(UltraGridBase grid, UltraGridBand band, UltraGridRow parent)
+        {
+            this.grid = grid; Band = band; ParentRow = parent;
+        }
+
+        internal UltraGridBase Grid => grid;
+        public UltraGridBand Band { get; }
+        public UltraGridRow ParentRow { get; }
+        public object ListObject { get; internal set; }
+        public RowsCollection ParentCollection { get; internal set; }
+        public int Index { get { var list = ParentCollection?.Ensure(); return list == null ? -1 : list.IndexOf(this); } }
+        public int ListIndex => Index;
+        public bool IsDataRow => true;
+        public object Tag { get; set; }
+        public bool Expanded { get; set; }
+        public bool Hidden { get; set; }
+        public Activation Activation { get; set; }
+        public ShowExpansionIndicator ExpansionIndicator { get; set; }
+        public int Height { get; set; } = 18;
+        public Appearance Appearance { get => appearance ?? (appearance = new Appearance()); set => appearance = value; }
+        internal bool HasAppearance => appearance != null;
+        public CellsCollection Cells => cells ?? (cells = new CellsCollection(this));
+
+        /// <summary>The rows under this one, one entry per child band; Nothing where the band has no child bands.</summary>
+        public ChildBandsCollection ChildBands
+        {
+            get
+            {
+                var bands = Band.ChildBandsOf.ToList();
+                if (bands.Count == 0) return null;
+                if (childBands == null || childBands.Count != bands.Count || childBands.List.Where((c, i) => c.Band != bands[i]).Any())
+                    childBands = new ChildBandsCollection(bands.Select(b => new UltraGridChildBand(grid, b, this)).ToList());
+                return childBands;
+            }
+        }
+
+        public bool HasChild() => ChildBands != null && ChildBands.List.Any(c => c.Rows.Count > 0);
+        public bool HasParent() => ParentRow != null;
+        public bool HasNextSibling() => GetSibling(SiblingRow.Next) != null;
+        public bool HasPrevSibling() => GetSibling(SiblingRow.Previous) != null;
+        public bool IsExpanded => Expanded;
+        public bool IsGroupByRow => false;
+        public bool IsFilteredOut => false;
+        /// <summary>The row's place among the rows shown (expanded child rows included), or -1.</summary>
+        public int VisibleIndex => GridElements.Displayed(grid.Rows).ToList().IndexOf(this);
+        public object GetCellValue(string columnKey) => Cells[columnKey].Value;
+        public object GetCellValue(UltraGridColumn column) => Cells[column].Value;
+
+        public void ExpandAll() { Expanded = true; if (ChildBands != null) foreach (UltraGridChildBand cb in ChildBands.List) cb.Rows.ExpandAll(true); grid.Invalidate(); }
+        public void CollapseAll()
+        {
+            Expanded = false;
+            if (ChildBands != null) foreach (UltraGridChildBand cb in ChildBands.List) foreach (UltraGridRow r in cb.Rows) r.CollapseAll();
+            grid.Invalidate();
+        }
+
+        /// <summary>Deletes the row's data (the data row, or the item from its list).</summary>
+        public bool Delete() => Delete(true);
+        public bool Delete(bool displayPrompt)
+        {
+            if (displayPrompt && MessageBox.Show("Delete the selected row?", "Delete Row", MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes) return false;
+            Band.Binding.Remove(ListObject, ParentRow?.ListObject);
+            grid.DataChanged();
+            return true;
+        }
+
+        public UltraGridRow GetChild(ChildRow which)
+        {
+            var rows = ChildBands?.List.SelectMany(c => c.Rows.Ensure()).ToList();
+            if (rows == null || rows.Count == 0) return null;
+            return which == ChildRow.First ? rows[0] : rows[rows.Count - 1];
+        }
+
+        public UltraGridRow GetSibling(SiblingRow which)
+        {
+            var list = ParentCollection?.Ensure();
+            if (list == null || list.Count == 0) return null;
+            int i = list.IndexOf(this);
+            switch (which)
+            {
+                case SiblingRow.First: return list[0] == this ? null : list[0];
+                case SiblingRow.Last: return list[list.Count - 1] == this ? null : list[list.Count - 1];
+                case SiblingRow.Next: return i + 1 < list.Count ? list[i + 1] : null;
+                default: return i > 0 ? list[i - 1] : null;
+            }
+        }
+
+        public bool Selected
+        {
+            get => grid.IsRowSelected(this, selected);
+            set { if (grid.SetRowSelected(this, value)) selected = value; }
+        }
+        internal bool SelectedFlag { get => selected; set => selected = value; }
+
+        /// <summary>Makes this the grid's active row.</summary>
+        public bool Activate() { grid.ActivateRow(this); return grid.ActiveRowInternal == this; }
+
+        public void Refresh() { grid.Invalidate(); }
+    }
+
+    public class CellsCollection : IEnumerable
+    {
+        private readonly UltraGridRow row;
+        private readonly Dictionary<UltraGridColumn, UltraGridCell> cells = new Dictionary<UltraGridColumn, UltraGridCell>();
+        internal CellsCollection(UltraGridRow row) { this.row = row; }
+
+        public int Count => row.Band.Columns.Count;
+        public UltraGridCell this[int index] => this[row.Band.Columns[index]];
+        public UltraGridCell this[string key] => this[row.Band.Columns[key]];
+        public UltraGridCell this[UltraGridColumn column]
+        {
+            get
+            {
+                if (!cells.TryGetValue(column, out var cell)) cells[column] = cell = new UltraGridCell(row, column);
+                return cell;
+            }
+        }
+        public IEnumerator GetEnumerator() => row.Band.Columns.Select(c => this[c]).ToList().GetEnumerator();
+    }
+
+    /// <summary>One value of a row: read from and written back to the bound data.</summary>
+    public class UltraGridCell
+    {
+        private object unboundValue;
+        private Appearance appearance;
+        internal UltraGridCell(UltraGridRow row, UltraGridColumn column) { Row = row; Column = column; }
+
+        public UltraGridRow Row { get; }
+        public UltraGridColumn Column { get; }
+        public UltraGridBand Band => Row.Band;
+        public object Tag { get; set; }
+        public Activation Activation { get; set; }
+        public Appearance Appearance { get => appearance ?? (appearance = new Appearance()); set => appearance = value; }
+        internal bool HasAppearance => appearance != null;
+
+        public object Value
+        {
+            get => Column.IsBound ? Row.Band.Binding.GetValue(Row.ListObject, Column.Key) : unboundValue;
+            set
+            {
+                if (Column.IsBound) Row.Band.Binding.SetValue(Row.ListObject, Column.Key, value);
+                else unboundValue = value;
+                Row.Grid.Invalidate();
+            }
+        }
+
+        /// <summary>The value as shown: blank for no value, else formatted by the column's Format.</summary>
+        public string Text
+        {
+            get
+            {
+                var v = Value;
+                if (v == null || v is DBNull) return "";
+                if (!string.IsNullOrEmpty(Column.Format) && v is IFormattable f) return f.ToString(Column.Format, null);
+                return Convert.ToString(v);
+            }
+        }
+
+        public bool Selected { get; set; }
+        public bool Activate() { Row.Grid.ActivateCell(this); return true; }
+    }
+
+    public class SelectedRowsCollection : IEnumerable
+    {
+        private readonly UltraGridBase grid;
+        internal readonly List<UltraGridRow> List = new List<UltraGridRow>();
+        internal SelectedRowsCollection(UltraGridBase grid) { this.grid = grid; }
+        public int Count => List.Count;
+        public UltraGridRow this[int index] => List[index];
+        public bool Contains(UltraGridRow row) => List.Contains(row);
+        public void Add(UltraGridRow row) { row.Selected = true; }
+        public void Remove(UltraGridRow row) { row.Selected = false; }
+        public void Clear()
+        {
+            if (List.Count == 0) return;
+            foreach (var r in List) r.SelectedFlag = false;
+            List.Clear();
+            grid.SelectionChanged(typeof(UltraGridRow));
+        }
+        public IEnumerator GetEnumerator() => List.ToList().GetEnumerator();
+    }
+
+    public class SelectedCellsCollection : IEnumerable
+    {
+        internal readonly List<UltraGridCell> List = new List<UltraGridCell>();
+        public int Count => List.Count;
+        public UltraGridCell this[int index] => List[index];
+        public void Clear() { foreach (var c in List) c.Selected = false; List.Clear(); }
+        public IEnumerator GetEnumerator() => List.ToList().GetEnumerator();
+    }
+
+    public class Selected
+    {
+        internal Selected(UltraGridBase grid) { Rows = new SelectedRowsCollection(grid); }
+        public SelectedRowsCollection Rows { get; }
+        public SelectedCellsCollection Cells { get; } = new SelectedCellsCollection();
+    }
+
+    public class UltraGridUIElement : ControlUIElementBase
+    {
+        internal UltraGridUIElement(Control control, UltraGridBase grid) : base(control) { UltraControl = grid; }
+        public UltraGridBase UltraControl { get; }
+        public UltraGridLayout Layout => UltraControl.DisplayLayout;
+    }
+
+    public class HeaderUIElement : UIElement
+    {
+        public HeaderUIElement(UIElement parent) : base(parent) { }
+        public HeaderBase Header => PrimaryContext as HeaderBase;
+        internal string Caption;
+        protected override void DrawBackColor(ref UIElementDrawParams p) { ControlPaint.DrawButton(p.Graphics, Rect, System.Windows.Forms.ButtonState.Normal); }
+        protected override void DrawForeground(ref UIElementDrawParams p)
+        {
+            TextRenderer.DrawText(p.Graphics, Caption ?? "", p.Font, Rectangle.Inflate(Rect, -2, 0), SystemColors.ControlText, TextFormatFlags.VerticalCenter | TextFormatFlags.Left | TextFormatFlags.EndEllipsis);
+        }
+    }
+
+    public class RowUIElement : UIElement
+    {
+        internal RowUIElement(UIElement parent, UltraGridRow row) : base(parent) { Row = row; PrimaryContext = row; }
+        public UltraGridRow Row { get; }
+    }
+
+    public class CellUIElement : UIElement
+    {
+        internal CellUIElement(UIElement parent, UltraGridCell cell) : base(parent) { Cell = cell; PrimaryContext = cell; }
+        public UltraGridCell Cell { get; }
+        protected override void DrawForeground(ref UIElementDrawParams p)
+        {
+            var cell = Cell;
+            var fore = Appearance?.ForeColor ?? Color.Empty;
+            if (fore.IsEmpty) fore = SystemColors.WindowText;
+            var r = Rect;
+            if (cell.Row.HasAppearance && cell.Row.Appearance.Image is Image img && cell.Column == GridElements.FirstVisible(cell.Row.Band))
+            {
+                p.Graphics.DrawImage(img, new Rectangle(r.X + 1, r.Y + (r.Height - Math.Min(16, r.Height)) / 2, Math.Min(16, r.Height), Math.Min(16, r.Height)));
+                r = new Rectangle(r.X + 18, r.Y, Math.Max(0, r.Width - 18), r.Height);
+            }
+            if (cell.Column.DataType == typeof(bool))
+            {
+                var v = cell.Value;
+                bool on = v is bool b && b;
+                int s = Math.Min(13, r.Height - 2);
+                ControlPaint.DrawCheckBox(p.Graphics, new Rectangle(r.X + (r.Width - s) / 2, r.Y + (r.Height - s) / 2, s, s), on ? System.Windows.Forms.ButtonState.Checked : System.Windows.Forms.ButtonState.Normal);
+                return;
+            }
+            var align = cell.Column.CellAppearance.TextHAlign == HAlign.Right ? TextFormatFlags.Right : cell.Column.CellAppearance.TextHAlign == HAlign.Center ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left;
+            TextRenderer.DrawText(p.Graphics, cell.Text, p.Font, Rectangle.Inflate(r, -2, 0), fore, align | TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix);
+        }
+    }
+
+    /// <summary>Lays a grid's visible rows and columns out as header, row and cell elements.</summary>
+    internal static class GridElements
+    {
+        internal static UltraGridColumn FirstVisible(UltraGridBand band) => band.Columns.FirstOrDefault(c => !c.Hidden);
+
+        /// <summary>The rows shown, in order: each row followed by the rows of its expanded child bands.</summary>
+        internal static IEnumerable<UltraGridRow> Displayed(RowsCollection rows)
+        {
+            foreach (UltraGridRow r in rows)
+            {
+                if (r.Hidden) continue;
+                yield return r;
+                if (r.Expanded && r.ChildBands != null)
+                    foreach (UltraGridChildBand cb in r.ChildBands.List)
+                        if (!cb.Band.Hidden)
+                            foreach (var c in Displayed(cb.Rows)) yield return c;
+            }
+        }
+
+        internal static int Indent(UltraGridBand band)
+        {
+            int x = 0;
+            for (var b = band; b.ParentBand != null; b = b.ParentBand) x += b.Indentation >= 0 ? b.Indentation : 16;
+            return x + Math.Max(0, band.Layout.Bands.List[0].Indentation);
+        }
+
+        /// <summary>The left edge and width of each visible column of a band within a given width.</summary>
+        internal static List<(UltraGridColumn col, int x, int w)> Columns(UltraGridBand band, int width)
+        {
+            var cols = band.Columns.Where(c => !c.Hidden).ToList();
+            var result = new List<(UltraGridColumn, int, int)>();
+            int x = Indent(band);
+            var fit = band.Layout.AutoFitStyle;
+            int total = cols.Sum(c => c.Width);
+            for (int i = 0; i < cols.Count; i++)
+            {
+                int w = cols[i].Width;
+                if (fit == AutoFitStyle.ExtendLastColumn && i == cols.Count - 1) w = Math.Max(w, width - x);
+                else if (fit == AutoFitStyle.ResizeAllColumns && total > 0) w = Math.Max(1, (width - Indent(band)) * cols[i].Width / total);
+                result.Add((cols[i], x, w));
+                x += w;
+            }
+            return result;
+        }
+
+        internal static int RowHeight(UltraGridBase grid) => Math.Max(grid.Font.Height + 4 + Math.Max(0, grid.DisplayLayout.Override.CellPadding) * 2, 16);
+
+        /// <summary>Adds the header and row elements of a grid (from its scroll position) to a root element.</summary>
+        internal static void AddRows(UltraGridBase grid, UIElement root, int topIndex)
+        {
+            var area = root.Rect;
+            int y = area.Y;
+            int h = RowHeight(grid);
+            var layout = grid.DisplayLayout;
+            if (layout.Bands.Count == 0) return;
+            var band0 = layout.Bands[0];
+            if (band0.ColHeadersVisible)
+            {
+                foreach (var (col, x, w) in Columns(band0, area.Width))
+                    root.AddChild(new HeaderUIElement(root) { Rect = new Rectangle(area.X + x, y, w, h), Caption = col.Header.Caption, PrimaryContext = new HeaderBase { Caption = col.Header.Caption } });
+                y += h;
+            }
+            foreach (var row in Displayed(grid.Rows).Skip(topIndex))
+            {
+                if (y >= area.Bottom) break;
+                row.Height = h;
+                var re = root.AddChild(new RowUIElement(root, row) { Rect = new Rectangle(area.X, y, area.Width, h) });
+                re.Appearance = grid.RowAppearance(row);
+                foreach (var (col, x, w) in Columns(row.Band, area.Width))
+                {
+                    var ce = re.AddChild(new CellUIElement(re, row.Cells[col]) { Rect = new Rectangle(area.X + x, y, w, h) });
+                    ce.Appearance = re.Appearance;
+                }
+                y += h;
+            }
+        }
+    }
+
+    /// <summary>
+    /// What the grid and the combo share: the bound data read into bands and rows, the layout, the
+    /// active row and the selection, drawn as header, row and cell elements.
+    /// </summary>
+    public abstract class UltraGridBase : UltraControlBase
+    {
+        private object dataSource;
+        private string dataMember = "";
+        private BandBinding binding;
+        private readonly RowsCollection rows;
+        private readonly List<DataTable> watchedTables = new List<DataTable>();
+        private DataSet watchedSet;
+        private IBindingList watchedList;
+        private int schemaVersion = -1, syncedSchema = -2;
+        internal int Version;
+        internal UltraGridRow ActiveRowInternal;
+        internal UltraGridRow HotRow;
+
+        protected UltraGridBase()
+        {
+            DisplayLayout = new UltraGridLayout(this);
+            rows = new RowsCollection(this, null, null);
+            Selected = new Selected(this);
+        }
+
+        public event InitializeRowEventHandler InitializeRow;
+
+        public UltraGridLayout DisplayLayout { get; }
+        public RowsCollection Rows => rows;
+        public Selected Selected { get; }
+        public string DataMember { get => dataMember; set { dataMember = value ?? ""; Rebind(); } }
+        public object DataSource { get => dataSource; set { dataSource = value; Rebind(); } }
+
+        /// <summary>Reads the data source again.</summary>
+        public void DataBind() { Rebind(); }
+
+        private void Rebind()
+        {
+            Unwatch();
+            binding = BandBinding.Create(dataSource, dataMember);
+            Watch();
+            schemaVersion++;
+            DataChanged();
+        }
+
+        private void Watch()
+        {
+            if (binding is TableBinding tb)
+            {
+                watchedSet = tb.Table.DataSet;
+                var tables = watchedSet != null ? watchedSet.Tables.Cast<DataTable>().ToList() : new List<DataTable> { tb.Table };
+                foreach (var t in tables)
+                {
+                    t.RowChanged += OnRowChanged; t.RowDeleted += OnRowChanged; t.TableCleared += OnTableCleared;
+                    t.Columns.CollectionChanged += OnSchemaChanged; t.ChildRelations.CollectionChanged += OnSchemaChanged;
+                    watchedTables.Add(t);
+                }
+                if (watchedSet != null) watchedSet.Relations.CollectionChanged += OnSchemaChanged;
+            }
+            else if (binding is ListBinding lb && lb.List is IBindingList bl)
+            {
+                watchedList = bl;
+                bl.ListChanged += OnListChanged;
+            }
+        }
+
+        private void Unwatch()
+        {
+            foreach (var t in watchedTables)
+            {
+                t.RowChanged -= OnRowChanged; t.RowDeleted -= OnRowChanged; t.TableCleared -= OnTableCleared;
+                t.Columns.CollectionChanged -= OnSchemaChanged; t.ChildRelations.CollectionChanged -= OnSchemaChanged;
+            }
+            watchedTables.Clear();
+            if (watchedSet != null) watchedSet.Relations.CollectionChanged -= OnSchemaChanged;
+            watchedSet = null;
+            if (watchedList != null) watchedList.ListChanged -= OnListChanged;
+            watchedList = null;
+        }
+
+        private void OnRowChanged(object sender, DataRowChangeEventArgs e) { DataChanged(); }
+        private void OnTableCleared(object sender, DataTableClearEventArgs e) { DataChanged(); }
+        private void OnSchemaChanged(object sender, CollectionChangeEventArgs e) { schemaVersion++; DataChanged(); }
+        private void OnListChanged(object sender, ListChangedEventArgs e)
+        {
+            if (e.ListChangedType == ListChangedType.PropertyDescriptorAdded || e.ListChangedType == ListChangedType.PropertyDescriptorDeleted || e.ListChangedType == ListChangedType.PropertyDescriptorChanged) schemaVersion++;
+            DataChanged();
+        }
+
+        /// <summary>Marks the rows to be read again on next use.</summary>
+        internal void DataChanged() { Version++; Invalidate(); }
+
+        /// <summary>Brings the bands and their bound columns in line with the data's tables, columns and relations.</summary>
+        internal void SyncBands()
+        {
+            if (syncedSchema == schemaVersion) return;
+            syncedSchema = schemaVersion;
+            var bands = DisplayLayout.Bands.List;
+            var wanted = new List<(BandBinding binding, UltraGridBand parent)>();
+            var order = new List<UltraGridBand>();
+            void Walk(BandBinding b, UltraGridBand parent, int depth)
+            {
+                var existing = bands.FirstOrDefault(x => x.ParentBand == parent && x.Key == b.Key && !order.Contains(x))
+                               ?? (parent == null ? bands.FirstOrDefault(x => x.ParentBand == null && !order.Contains(x)) : null);
+                var band = existing ?? new UltraGridBand(DisplayLayout, parent, b);
+                band.Binding = b;
+                order.Add(band);
+                var keys = b.ColumnKeys;
+                foreach (var k in keys)
+                    if (!band.Columns.Exists(k)) band.Columns.List.Insert(Math.Min(band.Columns.List.Count(c => c.IsBound), band.Columns.List.Count), new UltraGridColumn(band, k, b.ColumnType(k), true));
+                band.Columns.List.RemoveAll(c => c.IsBound && !keys.Contains(c.Key));
+                if (depth < 8) foreach (var child in b.Children) Walk(child, band, depth + 1);
+            }
+            if (binding != null) Walk(binding, null, 0);
+            else order.Add(bands.FirstOrDefault(b => b.ParentBand == null) ?? new UltraGridBand(DisplayLayout, null, null));
+            bands.Clear();
+            bands.AddRange(order);
+            Version++;
+        }
+
+        internal virtual void OnInitializeRow(InitializeRowEventArgs e)
+        {
+            if (EventManager.AllEventsEnabled) InitializeRow?.Invoke(this, e);
+        }
+
+        internal virtual void RowRemoved(UltraGridRow row)
+        {
+            if (Selected.Rows.List.Remove(row)) row.SelectedFlag = false;
+            if (ActiveRowInternal == row) ActiveRowInternal = null;
+        }
+
+        internal virtual bool IsRowSelected(UltraGridRow row, bool flag) => flag;
+
+        /// <summary>Selects or deselects one row; false where the grid refuses.</summary>
+        internal virtual bool SetRowSelected(UltraGridRow row, bool value)
+        {
+            if (row.SelectedFlag == value) return true;
+            var type = DisplayLayout.Override.SelectTypeRow;
+            if (value && type == SelectType.None) return false;
+            if (value && (type == SelectType.Single || type == SelectType.SingleAutoDrag))
+                foreach (var r in Selected.Rows.List.ToList()) { r.SelectedFlag = false; Selected.Rows.List.Remove(r); }
+            row.SelectedFlag = value;
+            if (value) Selected.Rows.List.Add(row); else Selected.Rows.List.Remove(row);
+            SelectionChanged(typeof(UltraGridRow));
+            return true;
+        }
+
+        internal virtual void SelectionChanged(Type type) { Invalidate(); }
+        internal abstract void ActivateRow(UltraGridRow row);
+        internal virtual void ActivateCell(UltraGridCell cell) { ActivateRow(cell.Row); }
+
+        /// <summary>The colours of a row as it stands: selected, active, hot-tracked or plain.</summary>
+        internal Appearance RowAppearance(UltraGridRow row)
+        {
+            var o = DisplayLayout.Override;
+            var a = new Appearance { BackColor = SystemColors.Window, ForeColor = SystemColors.WindowText };
+            void Over(Appearance x) { if (x == null) return; if (!x.BackColor.IsEmpty) a.BackColor = x.BackColor; if (!x.ForeColor.IsEmpty) a.ForeColor = x.ForeColor; }
+            Over(DisplayLayout.Appearance);
+            Over(o.RowAppearance);
+            if (row.HasAppearance) Over(row.Appearance);
+            if (row == HotRow) Over(o.HotTrackRowAppearance);
+            if (row.Selected) { a.BackColor = SystemColors.Highlight; a.ForeColor = SystemColors.HighlightText; Over(o.SelectedRowAppearance); }
+            if (row == ActiveRowInternal) Over(o.ActiveRowAppearance);
+            if (row.Activation == Activation.Disabled) a.ForeColor = SystemColors.GrayText;
+            return a;
+        }
+
+        internal int TopIndex;
+
+        protected override ControlUIElementBase CreateRootElement() => new UltraGridUIElement(this, this);
+
+        protected override void CreateChildElements(UIElement parent)
+        {
+            if (parent is UltraGridUIElement) GridElements.AddRows(this, parent, TopIndex);
+        }
+
+        /// <summary>The row drawn at a point of the control, if any.</summary>
+        internal UltraGridRow RowAt(Point pt) => (UIElement.ElementFromPoint(pt)?.GetContext(typeof(UltraGridRow)) as UltraGridRow)
+                                                 ?? ((UIElement.ElementFromPoint(pt)?.GetContext(typeof(UltraGridCell)) as UltraGridCell)?.Row);
+
+        internal UltraGridCell CellAt(Point pt) => UIElement.ElementFromPoint(pt)?.GetContext(typeof(UltraGridCell)) as UltraGridCell;
+
+        protected override void OnMouseMove(MouseEventArgs e)
+        {
+            var hot = RowAt(e.Location);
+            if (hot != HotRow) { HotRow = hot; Invalidate(); }
+            base.OnMouseMove(e);
+        }
+
+        protected override void OnMouseLeave(EventArgs e)
+        {
+            if (HotRow != null) { HotRow = null; Invalidate(); }
+            base.OnMouseLeave(e);
+        }
+
+        protected override void OnMouseWheel(MouseEventArgs e)
+        {
+            base.OnMouseWheel(e);
+            int count = GridElements.Displayed(Rows).Count();
+            TopIndex = Math.Max(0, Math.Min(count - 1, TopIndex - Math.Sign(e.Delta) * 3));
+            Invalidate();
+        }
+    }
+
+    /// <summary>The grid: rows shown in the control, an active row and cell, and selected rows.</summary>
+    public class UltraGrid : UltraGridBase
+    {
+        private UltraGridCell activeCell;
+
+        public UltraGrid() { SetStyle(ControlStyles.Selectable, true); TabStop = true; }
+
+        public event EventHandler AfterRowActivate;
+        public event EventHandler AfterCellActivate;
+        public event AfterSelectChangeEventHandler AfterSelectChange;
+        public event CellEventHandler CellChange;
+        public event CellEventHandler ClickCellButton;
+
+        public RowScrollRegion ActiveRowScrollRegion => new RowScrollRegion(this);
+
+        /// <summary>The row shown at a place among the rows shown, or Nothing.</summary>
+        public UltraGridRow GetRowAtVisibleIndex(int index)
+        {
+            var shown = GridElements.Displayed(Rows).ToList();
+            return index >= 0 && index < shown.Count ? shown[index] : null;
+        }
+
+        public UltraGridRow ActiveRow
+        {
+            get => ActiveRowInternal;
+            set => ActivateRow(value);
+        }
+
+        public UltraGridCell ActiveCell
+        {
+            get => activeCell;
+            set
+            {
+                if (value == activeCell) return;
+                activeCell = value;
+                if (value != null)
+                {
+                    ActivateRow(value.Row);
+                    if (EventManager.AllEventsEnabled) AfterCellActivate?.Invoke(this, EventArgs.Empty);
+                }
+                Invalidate();
+            }
+        }
+
+        internal override void ActivateRow(UltraGridRow row)
+        {
+            if (row == ActiveRowInternal) return;
+            ActiveRowInternal = row;
+            if (row == null || (activeCell != null && activeCell.Row != row)) activeCell = null;
+            ScrollIntoView(row);
+            Invalidate();
+            if (row != null && EventManager.AllEventsEnabled) AfterRowActivate?.Invoke(this, EventArgs.Empty);
+        }
+
+        internal override void ActivateCell(UltraGridCell cell) { ActiveCell = cell; }
+
+        internal override void RowRemoved(UltraGridRow row)
+        {
+            base.RowRemoved(row);
+            if (activeCell?.Row == row) activeCell = null;
+        }
+
+        internal override void SelectionChanged(Type type)
+        {
+            base.SelectionChanged(type);
+            if (EventManager.AllEventsEnabled) AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs(type));
+        }
+
+        private void ScrollIntoView(UltraGridRow row)
+        {
+            if (row == null) return;
+            var shown = GridElements.Displayed(Rows).ToList();
+            int i = shown.IndexOf(row);
+            if (i < 0) return;
+            int visible = Math.Max(1, ClientSize.Height / GridElements.RowHeight(this) - (DisplayLayout.Bands.Count > 0 && DisplayLayout.Bands[0].ColHeadersVisible ? 1 : 0));
+            if (i < TopIndex) TopIndex = i;
+            else if (i >= TopIndex + visible) TopIndex = i - visible + 1;
+        }
+
+        protected override bool IsInputKey(Keys keyData)
+        {
+            switch (keyData & Keys.KeyCode)
+            {
+                case Keys.Up: case Keys.Down: case Keys.Space: case Keys.Home: case Keys.End: return true;
+            }
+            return base.IsInputKey(keyData);
+        }
+
+        /// <summary>A click activates the cell and its row and selects the row; a check box cell that the click edits turns over.</summary>
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            Focus();
+            base.OnMouseDown(e);
+            if (e.Button != MouseButtons.Left) return;
+            var header = UIElement.ElementFromPoint(e.Location) as HeaderUIElement;
+            if (header != null && DisplayLayout.Override.HeaderClickAction == HeaderClickAction.SortSingle && DisplayLayout.Bands.Count > 0)
+            {
+                var col = DisplayLayout.Bands[0].Columns.FirstOrDefault(c => c.Header.Caption == header.Caption);
+                if (col != null)
+                {
+                    bool desc = col.SortIndicator == SortIndicator.Ascending;
+                    DisplayLayout.Bands[0].SortedColumns.List.Clear();
+                    DisplayLayout.Bands[0].SortedColumns.Add(col, desc);
+                }
+                return;
+            }
+            var cell = CellAt(e.Location);
+            if (cell == null) return;
+            var action = DisplayLayout.Override.CellClickAction;
+            if (cell.Row.Activation != Activation.Disabled)
+            {
+                if (DisplayLayout.Override.SelectTypeRow != SelectType.None && (ModifierKeys & (Keys.Shift | Keys.Control)) == 0)
+                {
+                    Selected.Rows.Clear();
+                    cell.Row.Selected = true;
+                }
+                ActiveCell = cell;
+            }
+            bool edits = action == CellClickAction.Default || action == CellClickAction.Edit || action == CellClickAction.EditAndSelectText;
+            if (edits && cell.Column.DataType == typeof(bool) && cell.Activation == Activation.AllowEdit && cell.Row.Activation == Activation.AllowEdit && cell.Column.CellActivation == Activation.AllowEdit)
+            {
+                cell.Value = !(cell.Value is bool b && b);
+                if (EventManager.AllEventsEnabled) CellChange?.Invoke(this, new CellEventArgs(cell));
+            }
+        }
+
+        /// <summary>Up and Down move the active row where the grid's handlers leave the key.</summary>
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (e.Handled) return;
+            var shown = GridElements.Displayed(Rows).ToList();
+            if (shown.Count == 0) return;
+            int i = ActiveRow == null ? -1 : shown.IndexOf(ActiveRow);
+            if (e.KeyCode == Keys.Down) { ActiveRow = shown[Math.Min(shown.Count - 1, i + 1)]; e.Handled = true; }
+            else if (e.KeyCode == Keys.Up) { ActiveRow = shown[Math.Max(0, i - 1)]; e.Handled = true; }
+        }
+    }
+}
