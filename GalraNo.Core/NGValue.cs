@@ -86,6 +86,23 @@ namespace GalraNo.Core
             catch (OverflowException) { return 0; }
         }
 
+        public short GetInt16Safe()
+        {
+            try { return IsNullOrEmpty ? (short)0 : Convert.ToInt16(Value is string ? ((string)Value).Trim() : Value, CultureInfo.InvariantCulture); }
+            catch (FormatException) { return 0; }
+            catch (InvalidCastException) { return 0; }
+            catch (OverflowException) { return 0; }
+        }
+
+        /// <summary>The first character of the value (a char(1) column); '\0' when there is none.</summary>
+        public char GetChar()
+        {
+            if (Value is char)
+                return (char)Value;
+            string s = IsNull ? string.Empty : ToString();
+            return s.Length == 0 ? '\0' : s[0];
+        }
+
         public int? GetNullableInt32()
         {
             return IsNullOrEmpty ? (int?)null : GetInt32();

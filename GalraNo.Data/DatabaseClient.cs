@@ -241,6 +241,8 @@ namespace GalraNo.Data
                     return DatabaseType.Oracle;
                 if (driver.Contains("sqlsrv") || driver.Contains("msodbcsql") || driver.Contains("sqlncli") || driver.Contains("tdsodbc"))
                     return DatabaseType.SqlServer;
+                if (driver.Contains("psqlodbc"))
+                    return DatabaseType.PostgreSQL;
                 if (driver.Contains("db2"))
                     return DatabaseType.DB2;
                 return DatabaseType.Unknown;
@@ -337,7 +339,7 @@ namespace GalraNo.Data
         public DBCommand CreateDBCommand(string commandText, params SmartParam[] parameters)
         {
             DbCommand cmd = Connection.CreateCommand();
-            cmd.CommandText = commandText;
+            cmd.CommandText = DBType == DatabaseType.PostgreSQL ? SqlText.ForPostgreSql(commandText) : commandText;
             cmd.CommandTimeout = SmartCommandTimeout;
             cmd.Transaction = m_Transaction;
             var command = new DBCommand(m_Settings.Driver, cmd);

@@ -10,7 +10,8 @@ namespace GalraNo.Data
         MSSQL = SqlServer,
         Sql2005 = SqlServer,
         Oracle = 2,
-        DB2 = 3
+        DB2 = 3,
+        PostgreSQL = 4
     }
 
     /// <summary>The provider a client connects through.</summary>

@@ -23,6 +23,12 @@ namespace GalraNo.Data
         {
         }
 
+        /// <summary>readOnly: the rows are only read (no Update).</summary>
+        public SmartDataTable(string commandText, DatabaseClient client, bool readOnly, params SmartParam[] parameters)
+            : this(commandText, client, readOnly ? Concurrency.ReadOnly : Concurrency.LastCallWins, parameters)
+        {
+        }
+
         public SmartDataTable(string commandText, DatabaseClient client, Concurrency concurrency, params SmartParam[] parameters)
         {
             m_CommandText = commandText;

@@ -19,6 +19,12 @@ namespace GalraNo.Data
             return new SmartValue(ServerDate);
         }
 
+        /// <summary>The value (a date and time column) as a server time; the zone reference id is 0.</summary>
+        public ServerDateTime GetServerDateTime()
+        {
+            return new ServerDateTime(GetDateTime());
+        }
+
         public static implicit operator SmartValue(string value)
         {
             return new SmartValue(value);

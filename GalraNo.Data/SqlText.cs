@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Text;
+using System.Text.RegularExpressions;
 
 namespace GalraNo.Data
 {
@@ -21,6 +22,24 @@ namespace GalraNo.Data
                     return false;
             }
             return true;
+        }
+
+        private static readonly Regex s_NoLock = new Regex(@"\s+WITH\s*\(\s*NOLOCK\s*\)", RegexOptions.IgnoreCase);
+        private static readonly Regex s_Execute = new Regex(@"^\s*EXEC(UTE)?\s+([\w.]+)\s*(.*?)\s*;?\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+
+        /// <summary>
+        /// SQL Server statement text as PostgreSQL takes it: a table hint WITH(NOLOCK) is dropped (reads there
+        /// never block), and "EXECUTE proc args" calls the function of that name: "SELECT * FROM proc(args)".
+        /// </summary>
+        public static string ForPostgreSql(string text)
+        {
+            if (string.IsNullOrEmpty(text))
+                return text;
+            text = s_NoLock.Replace(text, string.Empty);
+            Match m = s_Execute.Match(text);
+            if (m.Success)
+                text = "SELECT * FROM " + m.Groups[2].Value + "(" + m.Groups[3].Value + ")";
+            return text;
         }
 
         /// <summary>

@@ -62,3 +62,12 @@ ALTER TABLE sys_info ADD COLUMN IF NOT EXISTS ccow_user_id_suffix varchar(100);
 ALTER TABLE sys_info ADD COLUMN IF NOT EXISTS ccow_person_id_source varchar(60);
 ALTER TABLE sys_info ADD COLUMN IF NOT EXISTS ccow_interface_value varchar(10);
 ALTER TABLE sys_info ADD COLUMN IF NOT EXISTS ccow_user_id_source varchar(60);
+
+-- Patients as the CCOW patient subject looks them up (175 PersonInfo).
+CREATE TABLE IF NOT EXISTS person (
+    person_id        varchar(36)  NOT NULL PRIMARY KEY,
+    enterprise_id    varchar(5)   NOT NULL,
+    practice_id      varchar(4)   NOT NULL,
+    person_nbr       integer      NOT NULL,
+    other_id_number  varchar(30)
+);

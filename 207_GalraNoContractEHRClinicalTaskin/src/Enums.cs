@@ -9,7 +9,7 @@ namespace GalraNo.Contract.EHR.ClinicalTasking
     /// <summary>
     /// Encapsulate the types of task priorities
     /// </summary>
-    public enum TaskPriority { High, Normal, Low }
+    public enum TaskPriority { High, Normal, Low, Urgent = High }
     /// <summary>
     /// Encapsulates the status of a given task, including accepted, completed, assigned, pending, and rejected
     /// </summary>
@@ -17,7 +17,7 @@ namespace GalraNo.Contract.EHR.ClinicalTasking
     /// <summary>
     /// Encapsulates the possible responses to a given task
     /// </summary>
-    public enum TaskResponse { None, Accepted, Rejected }
+    public enum TaskResponse { None, Accepted, Rejected, Assigned = None }
     /// <summary>
     /// Encapsulates the type of recipient of a task. Users and groups can be recipients of a single task
     /// </summary>
@@ -25,7 +25,7 @@ namespace GalraNo.Contract.EHR.ClinicalTasking
     /// <summary>
     /// Encapsulates a workgroup, which has the additional scope of an EHR or EPM layer. This can be used for filtering task windows, or routing tasks to groups
     /// </summary>
-    public enum TaskWorkgroupType { Both, EHR, EPM }
+    public enum TaskWorkgroupType { Both, EHR, EPM, NONE = Both }
 
     /// <summary>
     /// Encapsulates the practice item types which can be attached to a clinical task
@@ -91,5 +91,5 @@ namespace GalraNo.Contract.EHR.ClinicalTasking
     /// <summary>
     /// Encapsulates the status of a given provider regarding office hours
     /// </summary>
-    public enum OutOfOfficeStatus { InOffice, OutOfOffice, Scheduled }
+    public enum OutOfOfficeStatus { InOffice, OutOfOffice, Scheduled, None = InOffice, Available = InOffice }
 }
