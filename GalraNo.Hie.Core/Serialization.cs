@@ -64,3 +64,6 @@ namespace GalraNo.Hie.Core
         }
     }
 }
+
+namespace GalraNo.Hie.Core.Core { internal static class NamespaceMarker { } }
+namespace GalraNo.Hie.Core.Tracing { internal static class NamespaceMarker { } }

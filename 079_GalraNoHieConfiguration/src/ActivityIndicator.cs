@@ -5,6 +5,8 @@ namespace GalraNo.Hie.Configuration
   /// </summary>
   public enum ActivityIndicator
   {
-    Ok, Warning, Error
+    Ok, Warning, Error,
+    // scratch: members the callers name
+    Success, Failure, Skipped, Bad, Failed, Cancel, Canceled, Cancelled, UserCancelled, Neutral, OK
   }
 }

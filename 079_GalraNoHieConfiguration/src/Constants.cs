@@ -6,3 +6,5 @@ namespace GalraNo.Hie.Configuration
         public const string CrossBranchUnitsExecutedKey = "CrossBranchUnitsExecuted";
     }
 }
+
+namespace GalraNo.Hie.Configuration.XmlWrappers { internal static class NamespaceMarker { } }

@@ -57,7 +57,8 @@ namespace GalraNo.Hie.Configuration
       Success,
       SuccessWithWarnings,
       Failure,
-      None
+      None,
+      NotNecessaryAtVersion
     }
 
     public double UpgradedToVersion { get; set; }

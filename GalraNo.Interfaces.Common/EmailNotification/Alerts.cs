@@ -309,6 +309,35 @@ namespace GalraNo.Interfaces.Common.EmailNotification
 
         public AlertList AlertList { get; set; }
 
+        /// <summary>Whether the monitor logs at every level (alertConfig verboseLogging="true").</summary>
+        public bool VerboseLogging { get; set; }
+
+        /// <summary>
+        /// Takes another configuration's settings and alerts; a daily status alert that stays
+        /// (same ID) keeps the time it was last sent. Null leaves this one as it is.
+        /// </summary>
+        public void Merge(AlertSystemConfiguration other)
+        {
+            if (other == null)
+            {
+                return;
+            }
+            Options = other.Options;
+            VerboseLogging = other.VerboseLogging;
+            AlertList merged = new AlertList();
+            foreach (string id in other.AlertList.IDs)
+            {
+                Alert alert = other.AlertList[id];
+                StatusAlert status = alert as StatusAlert;
+                if (status != null && AlertList.IDs.Contains(id) && AlertList[id] is StatusAlert)
+                {
+                    status.LastSent = ((StatusAlert)AlertList[id]).LastSent;
+                }
+                merged.Add(alert);
+            }
+            AlertList = merged;
+        }
+
         /// <summary>Reads an alertConfig element; an alertType this library does not know is an error.</summary>
         public static AlertSystemConfiguration FromXml(XElement element)
         {
@@ -317,6 +346,7 @@ namespace GalraNo.Interfaces.Common.EmailNotification
             {
                 return config;
             }
+            config.VerboseLogging = string.Equals((string)element.Attribute("verboseLogging"), "true", StringComparison.OrdinalIgnoreCase);
             XElement smtp = element.Element("smtp");
             if (smtp != null)
             {
@@ -346,7 +376,7 @@ namespace GalraNo.Interfaces.Common.EmailNotification
 
         public XElement ToXml()
         {
-            return new XElement("alertConfig",
+            return new XElement("alertConfig", new XAttribute("verboseLogging", VerboseLogging ? "true" : "false"),
                 new XElement("smtp", new XAttribute("server", Options.SmtpServer ?? string.Empty), new XAttribute("port", Options.SmtpPort),
                     new XAttribute("from", Options.From ?? string.Empty)),
                 new XElement("alertList", AlertList.IDs.Select(id => AlertList[id].ToXml())));

@@ -33,15 +33,15 @@ namespace GalraNo.Hie.Configuration.Attributes
         /// <param name="priorConfigVersionForUnit"></param>
         /// <param name="currentCodeBaseVersionForUnit"></param>
         /// <param name="currentConfigVersionForUnit"></param>
-        public UpgradeAttribute(string priorCodeBaseVersionForUnit, double priorConfigVersionForUnit, 
-            string currentCodeBaseVersionForUnit, double currentConfigVersionForUnit)
+        public UpgradeAttribute(string sourceRelease, double sourceVersion, 
+            string targetRelease, double targetVersion)
         {
-            CurrentVersionForUnit = currentConfigVersionForUnit;
-            PriorVersionForUnit = priorConfigVersionForUnit;
+            CurrentVersionForUnit = targetVersion;
+            PriorVersionForUnit = sourceVersion;
             // The version strings must parse with System.Version, as in "2.1.0"; a malformed
             // string makes the attribute throw when it is read.
-            CurrentCodeBaseVersionForUnit = new Version(currentCodeBaseVersionForUnit);
-            PriorCodeBaseVersionForUnit = new Version(priorCodeBaseVersionForUnit);
+            CurrentCodeBaseVersionForUnit = new Version(targetRelease);
+            PriorCodeBaseVersionForUnit = new Version(sourceRelease);
         }
 
         /// <summary>

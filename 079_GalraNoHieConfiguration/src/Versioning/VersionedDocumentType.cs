@@ -11,5 +11,7 @@ namespace GalraNo.Hie.Configuration.Versioning
     AgentsFile,
     AgentsConfig,
     AdminWebConfig,
+    iREM = iRem,
+    AppConfiguration = AgentsConfig,
    }
 }

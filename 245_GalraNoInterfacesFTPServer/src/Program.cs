@@ -1,0 +1,12 @@
+namespace GalraNo.Interfaces.FTPServer
+{
+    using System.ServiceProcess;
+
+    static class Program
+    {
+        static void Main()
+        {
+            ServiceBase.Run(new ServiceBase[] { new RosettaFTPService() });
+        }
+    }
+}
