@@ -13,7 +13,7 @@ for proj in $(dotnet sln Enterprise.sln list | grep '^tests/' | tr '\\' '/'); do
   name=$(sed -n 's:.*<AssemblyName>\(.*\)</AssemblyName>.*:\1:p' "$proj")
   [ -n "$name" ] || name=$(basename "$proj" | sed 's/\.[cv][sb]proj$//')
   dll="$(dirname "$proj")/bin/Release/net48/$name.dll"
-  mono "$runner" "$dll" -noshadow -nologo -xml "TestResults/$name.xml" || status=1
+  timeout 900 mono "$runner" "$dll" -noshadow -nologo -parallel none -xml "TestResults/$name.xml" || status=1
 done
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET

@@ -71,6 +71,12 @@ namespace GalraNo.Core
             return Convert.ToInt32(Value is string ? ((string)Value).Trim() : Value, CultureInfo.InvariantCulture);
         }
 
+        /// <summary>The value as bytes (a binary column); null when it is null.</summary>
+        public byte[] GetBytes()
+        {
+            return IsNull ? null : (byte[])Value;
+        }
+
         public short GetInt16()
         {
             if (IsNull)

@@ -24,7 +24,7 @@ namespace GalraNo.Data
         private DbConnection m_Connection;
         private DbTransaction m_Transaction;
         private DBDriver m_Driver;
-        private TimeZoneDbHelper m_TimeZoneDbHelper;
+        private TimeZoneDbHelper.Instance m_TimeZoneDbHelper;
 
         private sealed class Settings
         {
@@ -257,9 +257,9 @@ namespace GalraNo.Data
         /// <summary>Seconds each statement may run.</summary>
         public int SmartCommandTimeout { get; set; }
 
-        public TimeZoneDbHelper TimeZoneDbHelper
+        public TimeZoneDbHelper.Instance TimeZoneDbHelper
         {
-            get { return m_TimeZoneDbHelper ?? (m_TimeZoneDbHelper = new TimeZoneDbHelper(this)); }
+            get { return m_TimeZoneDbHelper ?? (m_TimeZoneDbHelper = new TimeZoneDbHelper.Instance(this)); }
         }
 
         internal DbTransaction CurrentTransaction

@@ -20,7 +20,7 @@ namespace GalraNo.Data
         {
         }
 
-        public ServerDateTime(TimeZoneDbHelper helper)
+        public ServerDateTime(TimeZoneDbHelper.Instance helper)
             : this(helper != null && helper.DatabaseClient != null && helper.DatabaseClient.IsConnected
                 ? helper.DatabaseClient.ServerNow() : ServerNow)
         {
@@ -36,7 +36,7 @@ namespace GalraNo.Data
             ReferenceId = referenceId;
         }
 
-        public ServerDateTime(TimeZoneDbHelper helper, DateTime serverTime) : this(serverTime, 0)
+        public ServerDateTime(TimeZoneDbHelper.Instance helper, DateTime serverTime) : this(serverTime, 0)
         {
         }
 

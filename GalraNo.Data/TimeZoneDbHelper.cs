@@ -6,45 +6,51 @@ namespace GalraNo.Data
     /// Time-zone support of a database. This client keeps every time in the database server's own zone:
     /// time zones are not enabled, and ServerDateTime values carry reference id 0.
     /// </summary>
-    public class TimeZoneDbHelper
+    public static class TimeZoneDbHelper
     {
-        private static TimeZoneDbHelper s_Instance;
-        private readonly DatabaseClient m_Client;
+        private static Instance s_Default;
 
-        internal TimeZoneDbHelper(DatabaseClient client)
+        /// <summary>Whether the process's database keeps times by zone.</summary>
+        public static bool TimeZonesEnabled
         {
-            m_Client = client;
+            get { return false; }
         }
 
         /// <summary>The helper made by the last CreateInstance; null before.</summary>
-        public static TimeZoneDbHelper Instance
+        public static Instance DefaultHelper
         {
-            get { return s_Instance; }
+            get { return s_Default; }
         }
 
-        public static TimeZoneDbHelper DefaultHelper
+        public static Instance CreateInstance(InstanceMgr instance, string dsn, string user, string password)
         {
-            get { return s_Instance; }
+            return s_Default = new DatabaseClient(instance, dsn, user, password).TimeZoneDbHelper;
         }
 
-        public static TimeZoneDbHelper CreateInstance(InstanceMgr instance, string dsn, string user, string password)
+        public static Instance CreateInstance(InstanceMgr instance, DatabaseDriver driver, string connectionString)
         {
-            return s_Instance = new DatabaseClient(instance, dsn, user, password).TimeZoneDbHelper;
+            return s_Default = new DatabaseClient(instance, driver, connectionString).TimeZoneDbHelper;
         }
 
-        public static TimeZoneDbHelper CreateInstance(InstanceMgr instance, DatabaseDriver driver, string connectionString)
+        /// <summary>The time-zone helper of one database connection.</summary>
+        public class Instance
         {
-            return s_Instance = new DatabaseClient(instance, driver, connectionString).TimeZoneDbHelper;
-        }
+            private readonly DatabaseClient m_Client;
 
-        public DatabaseClient DatabaseClient
-        {
-            get { return m_Client; }
-        }
+            internal Instance(DatabaseClient client)
+            {
+                m_Client = client;
+            }
 
-        public bool TimeZonesEnabled
-        {
-            get { return false; }
+            public DatabaseClient DatabaseClient
+            {
+                get { return m_Client; }
+            }
+
+            public bool TimeZonesEnabled
+            {
+                get { return false; }
+            }
         }
     }
 }

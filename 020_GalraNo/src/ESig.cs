@@ -16,7 +16,7 @@ namespace GalraNo
 	public partial class ESig : IDisposable
 	{
 		public enum enumImageType { bmp, jpeg, gif };
-		public enum enumDocumentType { document = 0, image, ics_images, lab_results };
+		public enum enumDocumentType { document = 0, image, ics_images, lab_results, jpg };
 		private enum DeviceType
 		{
 			Interlink = 1,

@@ -57,7 +57,7 @@ namespace GalraNo.Proxy.PersonLookup
         }
         public LookupResult FindByEncounterNumber(Int32 encounterNumber)
         {
-            return Invoke<LookupResult>("FindByEncounterNumbe", encounterNumber);
+            return Invoke<LookupResult>("FindByEncounterNumber", encounterNumber);
         }
 
         public PersonLookUpDisplay GetSettings()

@@ -111,7 +111,7 @@ Partial Public Class MITAREXMisc
 		End If
 
 		' A new writer is created and disposed for each message, so nothing is held between calls.
-		clsLogWriter = New XLogWriter(CStr(Process.GetCurrentProcess.GetHashCode), msDirectory & "GalraNoDebugLog.txt", True)
+		clsLogWriter = New XLogWriter(CStr(System.Diagnostics.Process.GetCurrentProcess.GetHashCode), msDirectory & "GalraNoDebugLog.txt", True)
 
 		clsQueueMsg = New QueueMsg(sStringToWrite)
 		clsLogWriter.WriteMessage(clsQueueMsg)
@@ -157,7 +157,7 @@ Partial Public Class MITAREXMisc
 		End If
 
 		clsQueueMsg = New QueueMsg(sMessage)
-		clsLogWriter = New XLogWriter(CStr(Process.GetCurrentProcess.GetHashCode), sFileName, True)
+		clsLogWriter = New XLogWriter(CStr(System.Diagnostics.Process.GetCurrentProcess.GetHashCode), sFileName, True)
 		clsLogWriter.WriteMessage(clsQueueMsg)
 		' Returns -1 (True) for every non-blank file name, since Resume Next always carries
 		' execution here. It returns 0 only for a blank name.

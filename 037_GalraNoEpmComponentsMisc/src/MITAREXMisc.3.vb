@@ -346,7 +346,7 @@ ErrorHandler:
             End Select
             ' The help control and the combo control are treated as single units; their inner
             ' controls are not changed.
-            If TypeOf ctl Is NGEPMHelp Then
+            If TypeOf ctl Is TALBETRAHelp Then
                 ' do not recurse into the help control
             ElseIf TypeOf ctl Is MITAREXComboEx Then
                 ' do not recurse into the combo control

@@ -72,8 +72,8 @@ Partial Public Class MITAREXMisc
                 CObj(cControl).OperationMode = 0
             Case "MITAREXTabControl"
                 cControl.Enabled = True
-            Case "NGEPMHelp"
-                ' Leaves before the recursion below, so nothing inside an NGEPMHelp is changed.
+            Case "TALBETRAHelp"
+                ' Leaves before the recursion below, so nothing inside the help control is changed.
                 Exit Sub
             Case Else
                 'other things we don't care about

@@ -22,12 +22,11 @@ namespace GalraNo.PatientPortal.Proxy
         {
             // Registration is done by convention rather than one line per proxy. Any proxy added
             // to this assembly is picked up without editing the registry.
-            Configure(cfg =>
             {
                 // using this setting all interfaces deriving from IService 
                 // are automatically registered with their corresponding proxy
-                cfg.Scan(
-                    delegate(AssemblyScanner scanner)
+                Scan(
+                    delegate(IAssemblyScanner scanner)
                     {
                         // Only this assembly is scanned, so proxies defined elsewhere are not
                         // registered by this registry.
@@ -35,11 +34,24 @@ namespace GalraNo.PatientPortal.Proxy
                         scanner.Convention<Scanner>();
                     }
                );
-            });
+            }
         }
 
         private class Scanner : IRegistrationConvention
         {
+            void IRegistrationConvention.ScanTypes(StructureMap.Graph.Scanning.TypeSet types, Registry registry)
+            {
+                foreach (Type type in types.FindTypes(StructureMap.Graph.Scanning.TypeClassification.Concretes))
+                {
+                    Type proxyType;
+                    if (GetProxyInterface(type, out proxyType))
+                    {
+                        Type concreteType = type;
+                        registry.For(proxyType).Use(concreteType.Name, context => CreateInstance(context, concreteType, proxyType));
+                    }
+                }
+            }
+
             /// <summary>
             /// This walks up the inheritance chain until it finds ProxyBase of T, then returns T as
             /// the service interface. For example, AlertProxy deriving from PatientPortalProxyBase

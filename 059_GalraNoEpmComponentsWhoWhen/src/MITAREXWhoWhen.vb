@@ -89,11 +89,11 @@ Public Class MITAREXWhoWhen
                 End If
 
                 If mbTimeZoneEnabled Then
-                    .FormatCol(2) = GalraNo.Epm.Components.Odbc.TransTypeFormat.dbDateTimeTZ
-                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.dbDateTimeTZ
+                    .FormatCol(2) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateTimeDateTimeTZ
+                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateTimeDateTimeTZ
                 Else
-                    .FormatCol(2) = GalraNo.Epm.Components.Odbc.TransTypeFormat.dbDateTime
-                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.dbDateTime
+                    .FormatCol(2) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateTimeDateTime
+                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateTimeDateTime
                 End If
 
             End With

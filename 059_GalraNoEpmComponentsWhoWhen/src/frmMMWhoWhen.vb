@@ -15,8 +15,8 @@ Friend Class frmMMWhoWhen
 
     Private Sub frmMMWhoWhen_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		MITAREXImages.SetupImage(picWhoWhen, "WHOWHEN")
-		picClose.ImageReg = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.PICCLOSETRANS)
-		picClose.ImageHover = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.PICCLOSE)
+		picClose.ImageReg = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.WhoWhenCloseRegA)
+		picClose.ImageHover = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.WhoWhenCloseFlyA)
 		MITAREXImages.SetupImage(picCloseStatic, "WHOWHENCLOSE")
 		MITAREXImages.SetupImage(picCloseDown, "WHOWHENCLOSEDOWN")
 		MITAREXImages.SetupImage(picCloseHigh, "WHOWHENCLOSEUP")

@@ -543,6 +543,8 @@ Partial Public Class MITAREXImages
         NewLoginNextpenDesktop = 694
         NewLoginNextpenPrint = 695
         EncounterBadDebtZeroBalanceSmall = 696
+        MessageBoxQuestionIcon = 697
+        SplashScreen = 698
     End Enum
 
     ''' <summary>

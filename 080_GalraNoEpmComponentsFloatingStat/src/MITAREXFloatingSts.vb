@@ -1,6 +1,6 @@
 Option Strict On
 Option Explicit On
-Imports GalraNo.Epm.Components.FloatingStatus.NgEpmFloatingStatusForm
+Imports GalraNo.Epm.Components.FloatingStatus.TalbeTraFloatingStatusForm
 
 
 Public Class MITAREXFloatingSts
@@ -95,7 +95,7 @@ Public Class MITAREXFloatingSts
 
     Private mbDetailedVersion As Boolean
     Private miMaxRec As Integer
-    Private mfrmFloatingStatus As NgEpmFloatingStatusForm
+    Private mfrmFloatingStatus As TalbeTraFloatingStatusForm
     Private mbIsReportServer As Boolean = False
 
 #End Region
@@ -134,9 +134,9 @@ Public Class MITAREXFloatingSts
         End If
 
         If mbDetailedVersion Then
-            mfrmFloatingStatus = New NgEpmFloatingStatusForm(NgEpmFloatingStatusForm.FormModeType.Detail)
+            mfrmFloatingStatus = New TalbeTraFloatingStatusForm(TalbeTraFloatingStatusForm.FormModeType.Detail)
         Else
-            mfrmFloatingStatus = New NgEpmFloatingStatusForm(NgEpmFloatingStatusForm.FormModeType.Regular)
+            mfrmFloatingStatus = New TalbeTraFloatingStatusForm(TalbeTraFloatingStatusForm.FormModeType.Regular)
         End If
 
         With mfrmFloatingStatus

@@ -78,8 +78,8 @@ Public Enum Limit
 End Enum
 
 ''' <summary>
-''' ngUndefined is -1, so ngEPM is 0 and the implicit values run up to ngPatReg = 45. Inserting
-''' a member above ngPatReg shifts every implicit value after it.
+''' ngUndefined is -1, so ngEPM is 0 and the implicit values run up to ngNextPenPrint = 47. Inserting
+''' a member above ngNextPenPrint shifts every implicit value after it.
 ''' </summary>
 Public Enum Product
     ngUndefined = -1
@@ -129,9 +129,11 @@ Public Enum Product
     ngNPP
     ngPopHealth
     ngPatReg
+    ngNextPenDesktop
+    ngNextPenPrint
 
     ''' <summary>
-    ''' Explicit jump: values 46 to 90 are unused, and ngFinancials through ngReportSvr follow
+    ''' Explicit jump: values 48 to 90 are unused, and ngFinancials through ngReportSvr follow
     ''' on as 92 to 98.
     ''' </summary>
     ngRosettaMgmt = 91

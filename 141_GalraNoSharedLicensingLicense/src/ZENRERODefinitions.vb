@@ -8,7 +8,7 @@ Public Class ZENRERODefinitions
 	''' array. If it is lower, an entry is left unallocated, or is out of range, and its With block
 	''' in the Initialize methods throws.
 	''' </summary>
-	Public Const ngProductCount As Short = 46
+	Public Const ngProductCount As Short = 48
 	Public Const ngLimitCount As Short = 61
 	Public Const ngDBMSCount As Short = 2
 
@@ -108,7 +108,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngART)
+		With mobjProducts(Product.ngAuditReportingTool)
 			.ProductID = "ART"
 			.ProductName = "Audit Report Tool"
 			.ProductLimits = ""
@@ -137,21 +137,21 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngMEDNEC)
+		With mobjProducts(Product.ngMedicalNecessity)
 			.ProductID = "MEDNEC"
 			.ProductName = "Medical Necessity"
 			.ProductLimits = ",8,9,"
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngRTS)
+		With mobjProducts(Product.ngManagedCareServer)
 			.ProductID = "RTS"
 			.ProductName = "Real-time Transaction Server"
 			.ProductLimits = ",24,25,26,"
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngPatEd)
+		With mobjProducts(Product.ngPatientEducation)
 			.ProductID = "PATED"
 			.ProductName = "Patient Education"
 			.ProductLimits = ",42,"
@@ -165,7 +165,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngNCSCONUTIL)
+		With mobjProducts(Product.ngZENDAVOConversionUtil)
 			.ProductID = "NCSCONUTIL"
 			' Products with no limits use "", vbNullString or Nothing. VB's = operator treats all
 			' three as equal, but calling .Length or another String method on the vbNullString or
@@ -183,7 +183,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngFASTFWD)
+		With mobjProducts(Product.ngChangeOfAddressUpdate)
 			' The ID differs from the display name. Anything that matches stored licence data must
 			' use ProductID, not ProductName.
 			.ProductID = "CHADDRUPD"
@@ -204,7 +204,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngBASICCT)
+		With mobjProducts(Product.ngBasicChartTracking)
 			.ProductID = "BASICCT"
 			.ProductName = "Basic Chart Tracking"
 			'UPGRADE_WARNING: Couldn't resolve default property of object mobjProducts(ngBasicCT).ProductLimits. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -212,7 +212,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngADVANCEDCT)
+		With mobjProducts(Product.ngAdvancedChartTracking)
 			.ProductID = "ADVANCEDCT"
 			.ProductName = "Advanced Chart Tracking"
 			'UPGRADE_WARNING: Couldn't resolve default property of object mobjProducts(ngAdvancedCT).ProductLimits. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -234,7 +234,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngICSBar)
+		With mobjProducts(Product.ngICSBarcode)
 			.ProductID = "ICSBAR"
 			.ProductName = "Doc Mgmt Barcode Engine"
 			.ProductLimits = ",45,49,"
@@ -255,14 +255,14 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngICSRS)
+		With mobjProducts(Product.ngICSRemoteScanning)
 			.ProductID = "ICSRS"
 			.ProductName = "Doc Mgmt Remote Scanning Server"
 			.ProductLimits = ",31,"
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngEMREXP)
+		With mobjProducts(Product.ngGalraNoEMRExpress)
 			.ProductID = "EMREXP"
 			.ProductName = "EHR Express"
 			' Same limit list as EMR. Both products therefore point at the same limit entries
@@ -271,7 +271,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngDOCFMT)
+		With mobjProducts(Product.ngDocumentFormat)
 			.ProductID = "DOCFMT"
 			.ProductName = "Document Format"
 			' Add-on product. ParentProduct ties it to EMR, and most add-ons here set no
@@ -280,14 +280,14 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngDOCIE)
+		With mobjProducts(Product.ngDocumentImportExport)
 			.ProductID = "DOCIE"
 			.ProductName = "Document Import/Export"
 			.ParentProduct = Product.ngEMR
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngTMPED)
+		With mobjProducts(Product.ngTemplateEditor)
 			.ProductID = "TMPED"
 			.ProductName = "Template Editor"
 			' This is the only add-on that also lists a limit, shared with EMR's list above.
@@ -296,14 +296,14 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngTMPIE)
+		With mobjProducts(Product.ngTemplateImportExport)
 			.ProductID = "TMPIE"
 			.ProductName = "Template Import/Export"
 			.ParentProduct = Product.ngEMR
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngFax)
+		With mobjProducts(Product.ngFaxing)
 			.ProductID = "FAX"
 			.ProductName = "Faxing"
 			.ParentProduct = Product.ngEMR
@@ -318,49 +318,49 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngACPPR)
+		With mobjProducts(Product.ngACPPIER)
 			.ProductID = "ACPPR"
 			.ProductName = "ACP/PIER"
 			.ParentProduct = Product.ngEMR
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngRTFFM)
+		With mobjProducts(Product.ngRTFFileMonitor)
 			.ProductID = "RTFFM"
 			.ProductName = "Document Monitor"
 			.ProductLimits = ",44,"
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngIMG)
+		With mobjProducts(Product.ngImaging)
 			.ProductID = "IMG"
 			.ProductName = "EHR Imaging"
 			.ParentProduct = Product.ngEMR
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngREGED)
+		With mobjProducts(Product.ngRegionEditor)
 			.ProductID = "REGED"
 			.ProductName = "Region Editor"
 			.ParentProduct = Product.ngEMR
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngNOTEM)
+		With mobjProducts(Product.ngNoteMonitor)
 			.ProductID = "NOTEM"
 			.ProductName = "Note Monitor"
 			.ParentProduct = Product.ngEMR
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngPATSYNC)
+		With mobjProducts(Product.ngPatientSync)
 			.ProductID = "PATSYNC"
 			.ProductName = "Patient Sync"
 			.ProductLimits = ",46,"
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngVISWEB)
+		With mobjProducts(Product.ngVisionWeb)
 			.ProductID = "VISWEB"
 			.ProductName = "Vision Web"
 			'UPGRADE_WARNING: Couldn't resolve default property of object mobjProducts(ngVisWeb).ProductLimits. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -368,14 +368,14 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngEEDITS) 'NGRealTimeEdits
+		With mobjProducts(Product.ngExternal3MEditsLevel1) 'NGRealTimeEdits
 			.ProductID = "EEDITS"
 			.ProductName = "NG Real Time Edits"
 			.ProductLimits = ",48,"
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngART)
+		With mobjProducts(Product.ngAuditReportingTool)
 			' ngART was already filled earlier in this method. Because this block runs later, its
 			' name and its vbNullString limit list are the values that remain. Edits to the
 			' earlier ngART block have no effect.
@@ -385,7 +385,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngNEXTMDRTS)
+		With mobjProducts(Product.ngNextMDRTScheduling)
 			.ProductID = "NEXTMDRTS"
 			.ProductName = "Patient Portal RT Scheduling"
 			.ProductLimits = ",52,"
@@ -399,7 +399,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjProducts() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjProducts(Product.ngHWPI)
+		With mobjProducts(Product.ngHWPatientInstructions)
 			.ProductID = "HWPI"
 			.ProductName = "Healthwise Patient Instructions"
 			.ProductLimits = ",55,"
@@ -456,7 +456,7 @@ Public Class ZENRERODefinitions
 		Dim i As Short
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEPMENT)
+		With mobjLimits(Limit.ngEPMEnterprise)
 			.LimitID = "EPMENT"
 			.LimitName = "EPM Enterprises"
 			' LimitType decides which lookup query and label the loop below attaches to this
@@ -465,70 +465,70 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEPMPRAC)
+		With mobjLimits(Limit.ngEPMPractice)
 			.LimitID = "EPMPRAC"
 			.LimitName = "EPM Practices"
 			.LimitType = LimitType.ngPractice
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEPMPROV)
+		With mobjLimits(Limit.ngEPMProvider)
 			.LimitID = "EPMPROV"
 			.LimitName = "EPM Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEPMUSER)
+		With mobjLimits(Limit.ngEPMUser)
 			.LimitID = "EPMUSER"
 			.LimitName = "EPM Users"
 			.LimitType = LimitType.ngUser
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEMRENT)
+		With mobjLimits(Limit.ngEMREnterprise)
 			.LimitID = "EMRENT"
 			.LimitName = "EHR Enterprises"
 			.LimitType = LimitType.ngEnterprise
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEMRPRAC)
+		With mobjLimits(Limit.ngEMRPractice)
 			.LimitID = "EMRPRAC"
 			.LimitName = "EHR Practices"
 			.LimitType = LimitType.ngPractice
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEMRPROV)
+		With mobjLimits(Limit.ngEMRProvider)
 			.LimitID = "EMRPROV"
 			.LimitName = "EHR Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEMRUSER)
+		With mobjLimits(Limit.ngEMRUser)
 			.LimitID = "EMRUSER"
 			.LimitName = "EHR Users"
 			.LimitType = LimitType.ngUser
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngMEDNECENT)
+		With mobjLimits(Limit.ngMNEnterprise)
 			.LimitID = "MEDNECENT"
 			.LimitName = "MN Enterprises"
 			.LimitType = LimitType.ngEnterprise
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngMEDNECPRAC)
+		With mobjLimits(Limit.ngMNPractice)
 			.LimitID = "MEDNECPRAC"
 			.LimitName = "MN Practices"
 			.LimitType = LimitType.ngPractice
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngRTSCONN)
+		With mobjLimits(Limit.ngMCConnection)
 			.LimitID = "RTSCONN"
 			' No LimitType is set, so this limit keeps the ZENREROLimit default. The loop below gives
 			' it SQL and a description only if that default matches one of its Case branches.
@@ -536,35 +536,35 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngPDAENT)
+		With mobjLimits(Limit.ngPDAEnterprise)
 			.LimitID = "PDAENT"
 			.LimitName = "PDA Enterprises"
 			.LimitType = LimitType.ngEnterprise
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngPDAPRAC)
+		With mobjLimits(Limit.ngPDAPractice)
 			.LimitID = "PDAPRAC"
 			.LimitName = "PDA Practices"
 			.LimitType = LimitType.ngPractice
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngPDAPROV)
+		With mobjLimits(Limit.ngPDAProvider)
 			.LimitID = "PDAPROV"
 			.LimitName = "PDA Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngPDAUSER)
+		With mobjLimits(Limit.ngPDAUser)
 			.LimitID = "PDAUSER"
 			.LimitName = "PDA Users"
 			.LimitType = LimitType.ngUser
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEPMPTPROV)
+		With mobjLimits(Limit.ngEPMPartTimeProvider)
 			.LimitID = "EPMPTPROV"
 			.LimitName = "EPM Part-time Providers"
 			.LimitType = LimitType.ngPartTimeProvider
@@ -574,7 +574,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEMRPTPROV)
+		With mobjLimits(Limit.ngEMRPartTimeProvider)
 			.LimitID = "EMRPTPROV"
 			.LimitName = "EHR Part-time Providers"
 			.LimitType = LimitType.ngPartTimeProvider
@@ -582,35 +582,35 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEASENT)
+		With mobjLimits(Limit.ngEASEnterprise)
 			.LimitID = "EASENT"
 			.LimitName = "EAS Enterprises"
 			.LimitType = LimitType.ngEnterprise
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEASPRAC)
+		With mobjLimits(Limit.ngEASPractice)
 			.LimitID = "EASPRAC"
 			.LimitName = "EAS Practices"
 			.LimitType = LimitType.ngPractice
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEASPROV)
+		With mobjLimits(Limit.ngEASProvider)
 			.LimitID = "EASPROV"
 			.LimitName = "EAS Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEASUSER)
+		With mobjLimits(Limit.ngEASUser)
 			.LimitID = "EASUSER"
 			.LimitName = "EAS Users"
 			.LimitType = LimitType.ngUser
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEASPTPROV)
+		With mobjLimits(Limit.ngEASPartTimeProvider)
 			.LimitID = "EASPTPROV"
 			.LimitName = "EAS Part-time Providers"
 			.LimitType = LimitType.ngPartTimeProvider
@@ -618,7 +618,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEPMWS)
+		With mobjLimits(Limit.ngEPMWorkstation)
 			.LimitID = "EPMWS"
 			.LimitName = "EPM Workstations"
 			' Workstation limits get only a ShortDescription in the loop below, never a NameSQL.
@@ -626,21 +626,21 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEMRWS)
+		With mobjLimits(Limit.ngEMRWorkstation)
 			.LimitID = "EMRWS"
 			.LimitName = "EHR Workstations"
 			.LimitType = LimitType.ngWorkstation
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEASWS)
+		With mobjLimits(Limit.ngEASWorkstation)
 			.LimitID = "EASWS"
 			.LimitName = "EAS Workstations"
 			.LimitType = LimitType.ngWorkstation
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEPMMLPROV)
+		With mobjLimits(Limit.ngEPMMidLevelProvider)
 			.LimitID = "EPMMLPROV"
 			.LimitName = "EPM Mid-level Providers"
 			.LimitType = LimitType.ngMidLevelProvider
@@ -648,7 +648,7 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEMRMLPROV)
+		With mobjLimits(Limit.ngEMRMidLevelProvider)
 			.LimitID = "EMRMLPROV"
 			.LimitName = "EHR Mid-level Providers"
 			.LimitType = LimitType.ngMidLevelProvider
@@ -657,7 +657,7 @@ Public Class ZENRERODefinitions
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
 		'UPGRADE_WARNING: Couldn't resolve default property of object mobjLimits(ngRTSENT).LimitType. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-		With mobjLimits(Limit.ngRTSENT)
+		With mobjLimits(Limit.ngRTSEnterprise)
 			.LimitID = "RTSENT"
 			.LimitName = "RTS Enterprises"
 			.LimitType = LimitType.ngEnterprise
@@ -665,7 +665,7 @@ Public Class ZENRERODefinitions
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
 		'UPGRADE_WARNING: Couldn't resolve default property of object mobjLimits(ngRTSPRAC).LimitType. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-		With mobjLimits(Limit.ngRTSPRAC)
+		With mobjLimits(Limit.ngRTSPractice)
 			.LimitID = "RTSPRAC"
 			.LimitName = "RTS Practices"
 			.LimitType = LimitType.ngPractice
@@ -673,28 +673,28 @@ Public Class ZENRERODefinitions
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
 		'UPGRADE_WARNING: Couldn't resolve default property of object mobjLimits(ngRTSPROV).LimitType. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-		With mobjLimits(Limit.ngRTSPROV)
+		With mobjLimits(Limit.ngRTSProvider)
 			.LimitID = "RTSPROV"
 			.LimitName = "RTS Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		with mobjLimits(Limit.ngDASHUSER)
+		with mobjLimits(Limit.ngDashboardUser)
 			.LimitID = "DASHUSER"
 			.LimitName = "Dashboard Users"
 			.LimitType = LimitType.ngUser
 		end with
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		with mobjLimits(Limit.ngDASHPROV)
+		with mobjLimits(Limit.ngDashboardProvider)
 			.LimitID = "DASHPROV"
 			.LimitName = "Dashboard Providers"
 			.LimitType = LimitType.ngProvider
 		end with
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		with mobjLimits(Limit.ngDASHPTPROV)
+		with mobjLimits(Limit.ngDashboardPartTimeProvider)
 			.LimitID = "DASHPTPROV"
 			.LimitName = "Dashboard Part-time Providers"
 			' Typed as ngProvider, not ngPartTimeProvider. It therefore gets the "Provider" label
@@ -702,7 +702,7 @@ Public Class ZENRERODefinitions
 			.LimitType = LimitType.ngProvider
 		end with
 
-		with mobjLimits(Limit.ngDASHMLPROV)
+		with mobjLimits(Limit.ngDashboardMidLevelProvider)
 			.LimitID = "DASHMLPROV"
 			.LimitName = "Dashboard Mid-Level Providers"
 			' Also typed as ngProvider rather than ngMidLevelProvider, with the same effect on its
@@ -711,21 +711,21 @@ Public Class ZENRERODefinitions
 		end with
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngICSWS)
+		With mobjLimits(Limit.ngICSWorkstation)
 			.LimitID = "ICSWS"
 			.LimitName = "ICS Workstations"
 			.LimitType = LimitType.ngWorkstation
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngICSRSWS)
+		With mobjLimits(Limit.ngICSRemoteScanningWorkstation)
 			.LimitID = "ICSRSWS"
 			.LimitName = "ICS Remote Scanning Workstations"
 			.LimitType = LimitType.ngWorkstation
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngICSUSER)
+		With mobjLimits(Limit.ngICSUser)
 			.LimitID = "ICSUSER"
 			.LimitName = "ICS Users"
 			.LimitType = LimitType.ngUser
@@ -739,77 +739,77 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngOPTIKWS)
+		With mobjLimits(Limit.ngOPTIKWorkstation)
 			.LimitID = "OPTIKWS"
 			.LimitName = "Optik Workstations"
 			.LimitType = LimitType.ngWorkstation
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngNEXTMDPROV)
+		With mobjLimits(Limit.ngNEXTMDProvider)
 			.LimitID = "NEXTMDPROV"
 			.LimitName = "NextMD Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngPATEDPROV)
+		With mobjLimits(Limit.ngPATEDProvider)
 			.LimitID = "PATEDPROV"
 			.LimitName = "Patient Education Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngFORMPROV)
+		With mobjLimits(Limit.ngFORMProvider)
 			.LimitID = "FORMPROV"
 			.LimitName = "Formulary Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngRTFFMPROV)
+		With mobjLimits(Limit.ngRTFFMProvider)
 			.LimitID = "RTFFMPROV"
 			.LimitName = "Document Monitor Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngPATSYNUSER)
+		With mobjLimits(Limit.ngPatientSyncProvider)
 			.LimitID = "PATSYNUSER"
 			.LimitName = "Patient Sync Users"
 			.LimitType = LimitType.ngUser
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEEDITSPRAC)
+		With mobjLimits(Limit.ngExternalEditsPractice)
 			.LimitID = "EEDITSPRAC"
 			.LimitName = "NG Real Time Edits Practices"
 			.LimitType = LimitType.ngPractice
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngICSBARWS)
+		With mobjLimits(Limit.ngICSBarcodeWorkstation)
 			.LimitID = "ICSBARWS"
 			.LimitName = "ICS Barcode Workstations"
 			.LimitType = LimitType.ngWorkstation
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngICSOCRUSER)
+		With mobjLimits(Limit.ngICSOCRUser)
 			.LimitID = "ICSOCRUSER"
 			.LimitName = "ICS OCR Users"
 			.LimitType = LimitType.ngUser
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngICSOCRWS)
+		With mobjLimits(Limit.ngICSOCRWorkstation)
 			.LimitID = "ICSOCRWS"
 			.LimitName = "ICS OCR Workstations"
 			.LimitType = LimitType.ngWorkstation
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngNEXTMDRTPROV)
+		With mobjLimits(Limit.ngNEXTMDRTSProvider)
 			' The LimitID "NEXTRTPROV" does not follow the enum name. Code that matches stored
 			' licence data must use the ID as written here.
 			.LimitID = "NEXTRTPROV"
@@ -825,28 +825,28 @@ Public Class ZENRERODefinitions
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngHWPIProv)
+		With mobjLimits(Limit.ngHWPatInstProvider)
 			.LimitID = "HWPIPROV"
 			.LimitName = "HW Patient Instructions Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngEMDPEDSProv)
+		With mobjLimits(Limit.ngEMDPedsProvider)
 			.LimitID = "EMDPPROV"
 			.LimitName = "EMDPEDS Providers"
 			.LimitType = LimitType.ngProvider
 		End With
 
 		'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngRTAPrac)
+		With mobjLimits(Limit.ngRTAPractice)
 			.LimitID = "RTAPRAC"
 			.LimitName = "NG Real Time Claims Practices"
 			.LimitType = LimitType.ngPractice
 		End With
 
 			'UPGRADE_NOTE: Object mobjLimits() may not be destroyed until it is garbage collected. More Information: http://www.vbtonet.com/ewis/ewi1011.aspx
-		With mobjLimits(Limit.ngPopHealthProv)
+		With mobjLimits(Limit.ngPOPHProvider)
 			.LimitID = "POPHPROV"
 			.LimitName = "Pop Health Providers"
 			.LimitType = LimitType.ngProvider

@@ -13,7 +13,7 @@ Partial Public Class NGEPMCDBADO
 	''' Fills asCodeDesc with codes in row 1 and descriptions in row 2, with entries starting at
 	''' index 1. The first two letters of sCodeListFile choose the source.
 	''' </summary>
-	Public Function DBLoadCodeListFileArray(ByRef asCodeDesc(,) As String, ByVal sCodeListFile As String, ByVal iFormat As Short, Optional ByVal bShowHiddenItems As Boolean = True, Optional ByVal bBypassRefresh As Boolean = False) As Short
+	Public Function DBLoadCodeListFileArray(ByRef asCodeDesc(,) As String, ByVal sCodeListFile As String, ByVal iFormat As Short, Optional ByVal bShowHiddenItems As Boolean = True, Optional ByVal bBypassRefresh As Boolean = False) As Short Implements INGEPMCDB.DBLoadCodeListFileArray
     Dim lIndex As Long
     Dim lErrorNum As Long
     Dim lIndexNext As Short

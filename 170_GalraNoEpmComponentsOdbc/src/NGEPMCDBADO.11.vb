@@ -19,7 +19,7 @@ Partial Public Class NGEPMCDBADO
 	Function DBLoadMulti(ByVal oCtrl As Object,
 	 ByRef cTrans As MITAREXTransType,
 	 ByRef iNumCols As Short,
-	 ByRef lNumRows As Integer) As Short
+	 ByRef lNumRows As Integer) As Short Implements INGEPMCDB.DBLoadMulti
 		Dim iRow As Integer, iCol As Short
 		Dim lRowHeaderIndex As Short
 		Dim sUnitHolder(,) As String

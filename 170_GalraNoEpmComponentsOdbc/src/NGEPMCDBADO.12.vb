@@ -12,7 +12,7 @@ Partial Public Class NGEPMCDBADO
     ''' Returns True on success, -2 when the query finds no row, otherwise DBLoadArray's own code.
     ''' With GenSQL set it returns True without touching any control.
     ''' </summary>
-    Public Function DBLoadSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short
+    Public Function DBLoadSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short Implements INGEPMCDB.DBLoadSingle
 
         Dim sVar As String = String.Empty
         Dim sVal As String
@@ -37,7 +37,7 @@ Partial Public Class NGEPMCDBADO
                 ' Counting stops at the first blank entry, so "a,,b" counts one column.
                 If Trim(String_parse(cTrans.VarColumns, ",", iNumVars + 1, iNumVars + 1)) <> String.Empty Then
                     iNumVars = iNumVars + 1
-                    If cTrans.VarFormat(iNumVars) = GalraNo.Epm.Components.TransTypeFormat.mmFormatTimeStamp Or cTrans.VarFormat(iNumVars) = GalraNo.Epm.Components.TransTypeFormat.mmFormatTimeStamp2 Then
+                    If cTrans.VarFormat(iNumVars) = TransTypeFormat.mmFormatTimeStamp Or cTrans.VarFormat(iNumVars) = TransTypeFormat.mmFormatTimeStamp2 Then
                         ' Any timestamp-formatted var column means the caller already asked for a
                         ' timestamp, so none is appended. cTrans is ByRef, so on a repeat call the
                         ' column appended below is found here and not added twice.
@@ -80,7 +80,7 @@ Partial Public Class NGEPMCDBADO
                     End If
 
                     Select Case meDBMS
-                        Case Misc.DBMSList.DB2
+                        Case DBMSList.DB2
                             sTemp = "modify_timestamp"
 
                         Case Else
@@ -95,7 +95,7 @@ Partial Public Class NGEPMCDBADO
                     ' The timestamp becomes the last var column, so control columns now start one
                     ' position later in data.
                     iNumCols = iNumCols + 1
-                    cTrans.VarFormat(iNumCols) = GalraNo.Epm.Components.TransTypeFormat.mmFormatTimeStamp
+                    cTrans.VarFormat(iNumCols) = TransTypeFormat.mmFormatTimeStamp
                 End If
             End If
         End If
@@ -121,7 +121,7 @@ Partial Public Class NGEPMCDBADO
         End If
 
         For i = 1 To iNumCols
-            If cTrans.VarFormat(i) = GalraNo.Epm.Components.TransTypeFormat.mmFormatNoTrim Then
+            If cTrans.VarFormat(i) = TransTypeFormat.mmFormatNoTrim Then
                 ' NoTrim keeps spaces but cuts the value at the first null character.
                 cTrans.Vars(i) = String_parse(data(i, 1), vbNullChar, 1, 1)
             Else
@@ -140,7 +140,7 @@ Partial Public Class NGEPMCDBADO
 
         ' Control i reads column i + iNumCols, because var columns always come first in data.
         For i = 1 To iSize - iNumCols
-            If cTrans.FormatCol(i) = GalraNo.Epm.Components.TransTypeFormat.mmFormatNoTrim Then
+            If cTrans.FormatCol(i) = TransTypeFormat.mmFormatNoTrim Then
                 sVal = String_parse(data(i + iNumCols, 1), vbNullChar, 1, 1)
             Else
                 sVal = Trim(data(i + iNumCols, 1))
@@ -152,7 +152,7 @@ Partial Public Class NGEPMCDBADO
                 sTemp = sVal
                 ' The code list's own format wins unless it is plain text. Then the column format
                 ' is used.
-                sVal = DBGetCodeFileDesc(cTrans.CodeListFile(i), sTemp, IIf(cTrans.CodeListFileFormat(i) <> GalraNo.Epm.Components.TransTypeFormat.mmFormatText, cTrans.CodeListFileFormat(i), cTrans.FormatCol(i)), Nothing)
+                sVal = DBGetCodeFileDesc(cTrans.CodeListFile(i), sTemp, IIf(cTrans.CodeListFileFormat(i) <> TransTypeFormat.mmFormatText, cTrans.CodeListFileFormat(i), cTrans.FormatCol(i)), Nothing)
                 Select Case (cTrans.FormatCol(i) \ 1000)
                     Case 2
                         sVal = UCase(sVal)
@@ -167,9 +167,9 @@ Partial Public Class NGEPMCDBADO
             Select Case sControl
 
                 Case "LABEL", "NGEPMCLABEL"
-                    If cTrans.FormatCol(i) = GalraNo.Epm.Components.TransTypeFormat.mmFormatVisible Then
+                    If cTrans.FormatCol(i) = TransTypeFormat.mmFormatVisible Then
                         oTrans(i).Visible = (VB.UCase(sVal) = "Y")
-                    ElseIf cTrans.FormatCol(i) = GalraNo.Epm.Components.TransTypeFormat.mmFormatColor Then
+                    ElseIf cTrans.FormatCol(i) = TransTypeFormat.mmFormatColor Then
                         If VB.UCase(sVal) = "Y" Then
                             oTrans(i).ForeColor = System.Drawing.Color.Blue
                         Else
@@ -192,7 +192,7 @@ Partial Public Class NGEPMCDBADO
                 Case "SICREDIT", "SILGEDIT", "NGEPMCMASKEDLONGBOXEX", "SIDBEDIT", "NGEPMCMASKEDDOUBLEBOXEX", "NGEPMCMASKEDCURRENCYBOXEX", "NGEPMCMASKEDNUMERICBOXEX"
                     ' An empty value stands for zero, so ShowZero is off only when the value is
                     ' empty.
-                    If cTrans.FormatCol(i) = GalraNo.Epm.Components.TransTypeFormat.mmFormatShowZero Then oTrans(i).ShowZero = Not (sVal = vbNullString)  ' show zero is only on amount columns value="" for 0 value
+                    If cTrans.FormatCol(i) = TransTypeFormat.mmFormatShowZero Then oTrans(i).ShowZero = Not (sVal = vbNullString)  ' show zero is only on amount columns value="" for 0 value
                     oTrans(i).RawData = sVal
                 Case "SIDTEDIT", "MMDATECOMBO", "NGEPMCDATECOMBO", "NUMERICUPDOWN", "TEXTBOX", "SSDROPDOWNEDIT"
                     oTrans(i).Text = sVal
@@ -238,10 +238,10 @@ Partial Public Class NGEPMCDBADO
                                 If VB.Left(UCase(cTrans.CodeListFile(i)), 2) = "MF" Or VB.Left(UCase(cTrans.CodeListFile(i)), 2) = "PM" Then
                                     ' A code missing from the list is added with its description
                                     ' and tag "code<Tab>Y", then selected.
-                                    oTrans(i).ListItems.Add( , , DBGetCodeFileDesc(cTrans.CodeListFile(i), sTemp, IIf(cTrans.CodeListFileFormat(i) <> GalraNo.Epm.Components.TransTypeFormat.mmFormatText, cTrans.CodeListFileFormat(i), cTrans.FormatCol(i)), Nothing), , , , , , sTemp & vbTab & "Y")
+                                    oTrans(i).ListItems.Add( , , DBGetCodeFileDesc(cTrans.CodeListFile(i), sTemp, IIf(cTrans.CodeListFileFormat(i) <> TransTypeFormat.mmFormatText, cTrans.CodeListFileFormat(i), cTrans.FormatCol(i)), Nothing), , , , , , sTemp & vbTab & "Y")
                                     oTrans(i).ListIndex = oTrans(i).ListCount - 1
                                 Else
-                                    oTrans(i).ListItems.Add( , , DBGetCodeFileDesc(cTrans.CodeListFile(i), sTemp, IIf(cTrans.CodeListFileFormat(i) <> GalraNo.Epm.Components.TransTypeFormat.mmFormatText, cTrans.CodeListFileFormat(i), cTrans.FormatCol(i)), Nothing), , , , , , sTemp & vbTab & "Y")
+                                    oTrans(i).ListItems.Add( , , DBGetCodeFileDesc(cTrans.CodeListFile(i), sTemp, IIf(cTrans.CodeListFileFormat(i) <> TransTypeFormat.mmFormatText, cTrans.CodeListFileFormat(i), cTrans.FormatCol(i)), Nothing), , , , , , sTemp & vbTab & "Y")
                                     oTrans(i).ListIndex = oTrans(i).ListCount - 1
                                 End If
 

@@ -6,7 +6,7 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Public Class NGEPMCDBADO
     Implements INGEPMCDB
 
-    Public Function DBRefreshMasters(ByVal sTableType As String) As Short
+    Public Function DBRefreshMasters(ByVal sTableType As String) As Short Implements INGEPMCDB.DBRefreshMasters
         '**********************************************************************************************************
         '* Summary: Check to see if we need to refresh the code tables, and if the necessary for feel free to do so.
         '*
@@ -46,8 +46,8 @@ Partial Public Class NGEPMCDBADO
             ' Timer counts seconds since midnight, and mlCTTimer is Shared, so across all
             ' instances the code_tables timestamp is read at most once every 120 seconds.
             ' Calls in between return -1 without touching the database.
-            If Timer - mlCTTimer > 120 Then
-                mlCTTimer = CInt(Timer)
+            If DateAndTime.Timer - mlCTTimer > 120 Then
+                mlCTTimer = CInt(DateAndTime.Timer)
             Else
                 DBRefreshMasters = -1
                 Exit Function
@@ -88,8 +88,8 @@ Partial Public Class NGEPMCDBADO
                 ' ML_NOW skips both the 30-second throttle and the timestamp compare, so it
                 ' always reloads and leaves msSaveTSML as it was.
                 If sTableType = "ML" Then
-                    If Timer - mlMLTimer > 30 Then
-                        mlMLTimer = CInt(Timer)
+                    If DateAndTime.Timer - mlMLTimer > 30 Then
+                        mlMLTimer = CInt(DateAndTime.Timer)
                     Else
                         DBRefreshMasters = -1
                         Exit Function
@@ -305,7 +305,7 @@ Partial Public Class NGEPMCDBADO
         End SyncLock
     End Sub ' RefreshCodeTables
 
-    Public Function DBSetMaxLengths(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef dtSchema As Object = Nothing) As Short
+    Public Function DBSetMaxLengths(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef dtSchema As Object = Nothing) As Short Implements INGEPMCDB.DBSetMaxLengths
         '**********************************************************************************************************
         '* Summary: Open a recordset and set the max length for columns that have a MaxLength parameter
         '*          By doing it this way we are assured that we get the correct length for editboxes causing

@@ -10,7 +10,7 @@ Partial Public Class NGEPMCDBADO
 	                             Hstmt As Integer, _
 	                             sProc As String, _
 	                             sSQL As String, _
-	                             ByRef iNumCols As Short) As Short
+	                             ByRef iNumCols As Short) As Short Implements INGEPMCDB.DBStartTrans
 		
 		
 		Dim iReturn As Short = -1
@@ -171,7 +171,7 @@ Partial Public Class NGEPMCDBADO
 	                                   ByRef asSQLData(,) As String, _
 	                                   ByRef iNumCols As Short, _
 	                                   ByRef lNumRows As Integer, _
-	                                   ByVal sTable As String)  As Short
+	                                   ByVal sTable As String)  As Short Implements INGEPMCDB.LoadSPResultsArray
 		
 		
 		Dim iReturn As Short
@@ -293,7 +293,7 @@ Partial Public Class NGEPMCDBADO
 	                                     ByRef asSQLData(,) As String, _
 	                                     ByRef iNumCols As Short, _
 	                                     ByRef lNumRows As Integer, _
-	                                     ByVal sTable As String) As Object
+	                                     ByVal sTable As String) As Object Implements INGEPMCDB.LoadSPResultsArrayDS
 		
 		Dim sValue As String = String.Empty
 		Dim sSessionTrans, sSessionTable, sSessionColumns As String
@@ -317,7 +317,7 @@ Partial Public Class NGEPMCDBADO
 	                                    ByRef cTrans As MITAREXTransType, _
 	                                    ByRef iNumCols As Short, _
 	                                    ByRef lNumRows As Integer, _
-	                                    ByVal sTable As String) As Short
+	                                    ByVal sTable As String) As Short Implements INGEPMCDB.LoadSPResultsObject
 		
 		
 		Dim iReturn As Short
@@ -433,7 +433,7 @@ Partial Public Class NGEPMCDBADO
 	
 	Public Function GetTempTableCreate(ByVal sTable As String, _
 	                                   ByVal iNumCols As Short, _
-	                                   ByVal sColumns As String) As Object
+	                                   ByVal sColumns As String) As Object Implements INGEPMCDB.GetTempTableCreate
 		
 		Dim iCounter As Short
 		Dim sSql As String = String.Empty
@@ -460,7 +460,7 @@ Partial Public Class NGEPMCDBADO
 	Public Function DBTransMulti(ByVal oTrans As Object, _
 	                             ByRef cTrans As MITAREXTransType, _
 	                             ByRef iNumCols As Short, _
-	                             ByRef lNumRows As Integer) As Short
+	                             ByRef lNumRows As Integer) As Short Implements INGEPMCDB.DBTransMulti
 		
 		Dim cTransTS() As MITAREXTransTSType
 		Dim cTransSingle As MITAREXTransType

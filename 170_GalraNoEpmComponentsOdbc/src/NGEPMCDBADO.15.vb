@@ -9,7 +9,7 @@ Partial Public Class NGEPMCDBADO
 
 #Region "General Routines"
 	'Invoke odbc logic for a given transaction
-    Public Function DBTransSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short
+    Public Function DBTransSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short Implements INGEPMCDB.DBTransSingle
 
         SyncLock mobjLock
             Const sMODULE As String = "NGEPMCDB.DBTransSingle"

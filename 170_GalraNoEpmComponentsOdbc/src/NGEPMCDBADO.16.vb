@@ -3,9 +3,9 @@ Imports NGVB = Microsoft.VisualBasic.Compatibility.VB6
 Imports System.Data.Odbc
 Imports System.Data.SqlClient
 Partial Public Class NGEPMCDBADO
-	Implements NGEPMCDB.INGEPMCDB
+	Implements INGEPMCDB
 
-	Public Function DBTransText(ByVal oTrans As Object, ByRef cTrans As GalraNo.Epm.Components.UI.MITAREXTransType) As Short
+	Public Function DBTransText(ByVal oTrans As Object, ByRef cTrans As MITAREXTransType) As Short Implements INGEPMCDB.DBTransText
 		If moParent.IsDistributed AndAlso Not moParent.IsServerSide Then
 			Try
 				Return moParent.RemoteDB.DBTransText(oTrans, cTrans)
@@ -59,7 +59,7 @@ Partial Public Class NGEPMCDBADO
 							sSQL = cTrans.Trans
 						Else
 							Select Case DBMS
-								Case DBMSList.msSQL
+								Case DBMSList.ngSqlServer
 									sSQL = cTrans.Trans & " " & cTrans.Columns & "," & sColumn & "modify_timestamp from " & cTrans.Table & " " & cTrans.Where & " " & cTrans.OrderBy
 								Case Else
 									sSQL = cTrans.Trans & " " & cTrans.Columns & "," & sColumn & "row_timestamp from " & cTrans.Table & " " & cTrans.Where & " " & cTrans.OrderBy
@@ -248,7 +248,7 @@ Partial Public Class NGEPMCDBADO
 		ParseCount = iCount
 	End Function
 
-	Public Sub DBMousePointer(ByVal bMode As Boolean, ByVal iSavePointer As Integer)
+	Public Sub DBMousePointer(ByVal bMode As Boolean, ByVal iSavePointer As Integer) Implements INGEPMCDB.DBMousePointer
 		On Error Resume Next
 
 

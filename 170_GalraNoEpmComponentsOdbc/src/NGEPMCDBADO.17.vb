@@ -13,7 +13,7 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Public Class NGEPMCDBADO
 
 
-	Public Function DBCounter(eType As CounterType, sMode As CounterMode, Optional sUpdateValue As String = "", Optional ByRef bExecFlag As Boolean = False) As String
+	Public Function DBCounter(eType As CounterType, sMode As CounterMode, Optional sUpdateValue As String = "", Optional ByRef bExecFlag As Boolean = False) As String Implements INGEPMCDB.DBCounter
 		Dim sNextNumber As Object
 		Dim iFormat As Short
 		Dim cTrans As MITAREXTransType = New MITAREXTransType
@@ -450,7 +450,7 @@ Err_Renamed:
 	End Function
 
 
-	Function GetTempFilePath() As String
+	Function GetTempFilePath() As String Implements INGEPMCDB.GetTempFilePath
 		Dim sTmpPath As String = String.Empty
 		Dim iRet As Integer
 		Dim sImarTemp As New VB6.FixedLengthString(255)
@@ -464,7 +464,7 @@ Err_Renamed:
 
 	End Function
 
-	Function GetTempFile() As String
+	Function GetTempFile() As String Implements INGEPMCDB.GetTempFile
 		Dim iRet As Integer
 		Dim sImarTemp As New VB6.FixedLengthString(255)
 
@@ -477,7 +477,7 @@ Err_Renamed:
 		GetTempFile = Trim(Left(sImarTemp.Value, InStr(sImarTemp.Value, Chr(0)) - 1))
 	End Function
 
-	Public Function GetTempDir() As String
+	Public Function GetTempDir() As String Implements INGEPMCDB.GetTempDir
 		Dim iRet As Integer
 		Dim sImarTemp As New VB6.FixedLengthString(255)
 
@@ -486,7 +486,7 @@ Err_Renamed:
 
 	End Function
 
-	Function GetWinDir() As String
+	Function GetWinDir() As String Implements INGEPMCDB.GetWinDir
 		Dim iRet As Integer
 		Dim sImarTemp As New VB6.FixedLengthString(255)
 		iRet = GetWindowsDirectory(sImarTemp.Value, 144)

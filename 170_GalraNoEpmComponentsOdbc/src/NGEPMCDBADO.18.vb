@@ -54,7 +54,7 @@ Partial Public Class NGEPMCDBADO
     ''' missing row, 0 when unzip or UNC copy fails, and otherwise the select result. Compressed and
     ''' uncompressed files both end up under the cache file name.
     ''' </summary>
-    Public Function DBReadBinary(ByVal sImageID As String, ByRef sFile As String, Optional ByVal bCacheInd As Boolean = False, Optional ByVal bSkipCache As Boolean = False, Optional ByVal sImageType As String = "") As Short
+    Public Function DBReadBinary(ByVal sImageID As String, ByRef sFile As String, Optional ByVal bCacheInd As Boolean = False, Optional ByVal bSkipCache As Boolean = False, Optional ByVal sImageType As String = "") As Short Implements INGEPMCDB.DBReadBinary
         Dim sSearchID As String = String.Empty
         Dim sImageIDTime As String = String.Empty
         Dim sImageDate As String = String.Empty
@@ -328,7 +328,7 @@ DBReadBinaryError:
     ''' Loads the image into memory instead of the cache. outputStream is set to Nothing for an
     ''' empty ID or a missing row, and the return codes match the file overload.
     ''' </summary>
-    Public Function DBReadBinary(ByVal sImageID As String, ByRef outputStream As System.IO.MemoryStream) As Short
+    Public Function DBReadBinary(ByVal sImageID As String, ByRef outputStream As System.IO.MemoryStream) As Short Implements INGEPMCDB.DBReadBinary
         Dim sSearchID As String = String.Empty
         Dim sImageIDTime As String = String.Empty
         Dim sImageDate As String = String.Empty

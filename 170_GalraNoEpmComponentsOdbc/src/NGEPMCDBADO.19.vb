@@ -26,7 +26,7 @@ Partial Public Class NGEPMCDBADO
    ''' Otherwise the primary images row is deleted, then the alternate-DSN row or UNC file,
    ''' according to the stored storage type.
    ''' </summary>
-   Function DBDeleteBinary(ByVal sImageID As String) As Short
+   Function DBDeleteBinary(ByVal sImageID As String) As Short Implements INGEPMCDB.DBDeleteBinary
        'This function is used by the client for both Server & 2 Tier Environments
 
        Dim sImageFileName As String = String.Empty
@@ -166,7 +166,7 @@ ErrorHandler:
   ByVal sImageID As String, _
   ByVal sFile As String, _
   Optional ByVal bCacheInd As Boolean = False, _
-  Optional ByVal bSuppressStatus As Boolean = False)
+  Optional ByVal bSuppressStatus As Boolean = False) Implements INGEPMCDB.DBWriteBinary
      Dim abytData() As Byte
      Dim bShowStatus As Boolean
      Dim bFoundImage As Boolean

@@ -38,7 +38,7 @@ Partial Public Class NGEPMCDBADO
     ''' Items(i).Selected and Items.Count. miPreActionSelectedCount must hold the count left by the
     ''' previous call, or a value seeded through PreActionSelectedCount.
     ''' </summary>
-    Public Sub DBCheckComboSelectAllOptions(ByVal cCtrl As Object)
+    Public Sub DBCheckComboSelectAllOptions(ByVal cCtrl As Object) Implements INGEPMCDB.DBCheckComboSelectAllOptions
         ' Short counters limit the list to 32767 entries.
         Dim lCtr As Short, lCtr2 As Short, lTotalSelected As Short
 
@@ -165,7 +165,7 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
     End Property
 
     'Sets the message box title for all message boxes.
-    Public WriteOnly Property MessageBoxTitle() As String
+    Public WriteOnly Property MessageBoxTitle() As String Implements INGEPMCDB.MessageBoxTitle
         'Returning is not needed or not wanted at this time...
         Set(ByVal Value As String)
             ' Forwards to the misc object, so MMMisc must be set before this is assigned.
@@ -190,7 +190,7 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
     ''' <summary>
     ''' The Integer field is returned as Short.
     ''' </summary>
-    Public ReadOnly Property LastExecManyErrorIndex() As Short
+    Public ReadOnly Property LastExecManyErrorIndex() As Short Implements INGEPMCDB.LastExecManyErrorIndex
         Get
             LastExecManyErrorIndex = miLastExecManyErrorIndex
         End Get
@@ -281,7 +281,7 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
 
     ' Appt_Nbr, Batch_Nbr, and Document_Nbr
     ' There must always be only one Appt_Nbr, Batch_Nbr, and Document_Nbr
-    Public Property ApptNbrLastModified() As String
+    Public Property ApptNbrLastModified() As String Implements INGEPMCDB.ApptNbrLastModified
         Get
             ' Appt_Nbr, Batch_Nbr and Document_Nbr each hold one last-modified value. Setting one
             ' replaces the previous value.
@@ -292,7 +292,7 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
         End Set
     End Property
 
-    Public Property BatchNbrLastModified() As String
+    Public Property BatchNbrLastModified() As String Implements INGEPMCDB.BatchNbrLastModified
         Get
             BatchNbrLastModified = Me.msBatchNbrLastModified
         End Get
@@ -301,7 +301,7 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
         End Set
     End Property
 
-    Public Property DocumentNbrLastModified() As String
+    Public Property DocumentNbrLastModified() As String Implements INGEPMCDB.DocumentNbrLastModified
         Get
             DocumentNbrLastModified = Me.msDocumentNbrLastModified
         End Get
@@ -328,19 +328,19 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
         End Get
     End Property
 
-    Public ReadOnly Property DBProcessing() As Boolean
+    Public ReadOnly Property DBProcessing() As Boolean Implements INGEPMCDB.DBProcessing
         Get
             Return gbDBProcessing
         End Get
     End Property
 
-    Public ReadOnly Property DBSubsetMode() As Boolean
+    Public ReadOnly Property DBSubsetMode() As Boolean Implements INGEPMCDB.DBSubsetMode
         Get
             Return gbDBSubsetMode
         End Get
     End Property
 
-    Public ReadOnly Property TimeStampUser() As Boolean
+    Public ReadOnly Property TimeStampUser() As Boolean Implements INGEPMCDB.TimeStampUser
         Get
             Return gsTSUser
         End Get
@@ -357,7 +357,7 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
         End Set
     End Property
 
-    Public Property EnableAutoCommit() As Boolean
+    Public Property EnableAutoCommit() As Boolean Implements INGEPMCDB.EnableAutoCommit
         Get
             EnableAutoCommit = mbEnableAutoCommit
         End Get
@@ -379,13 +379,13 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
     ''' Lets a caller seed the count before a list action. DBCheckComboSelectAllOptions overwrites
     ''' it at the end of every call.
     ''' </summary>
-    Public WriteOnly Property PreActionSelectedCount() As Short
+    Public WriteOnly Property PreActionSelectedCount() As Short Implements INGEPMCDB.PreActionSelectedCount
         Set(ByVal Value As Short)
             miPreActionSelectedCount = Value
         End Set
     End Property
 
-    Public ReadOnly Property LastSQL() As String
+    Public ReadOnly Property LastSQL() As String Implements INGEPMCDB.LastSQL
         Get
             ' Returns the last statement after DBGetNativeSQL has processed it, not the raw text
             ' that was saved.
@@ -393,7 +393,7 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
         End Get
     End Property
 
-    Public ReadOnly Property LastSQLError() As String
+    Public ReadOnly Property LastSQLError() As String Implements INGEPMCDB.LastSQLError
         Get
             LastSQLError = msError
         End Get
@@ -530,7 +530,7 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
         End Get
     End Property
 
-    Public Property ReportServer() As Boolean
+    Public Property ReportServer() As Boolean Implements INGEPMCDB.ReportServer
         Get
             ReportServer = Me.mbReportServer
         End Get
@@ -568,19 +568,19 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
         End Set
     End Property
 
-    Public WriteOnly Property AppBuild() As String
+    Public WriteOnly Property AppBuild() As String Implements INGEPMCDB.AppBuild
         Set(ByVal Value As String)
             Me.msAppBuild = Value
         End Set
     End Property
 
-    Public WriteOnly Property AppName() As String
+    Public WriteOnly Property AppName() As String Implements INGEPMCDB.AppName
         Set(ByVal Value As String)
             Me.msAppName = Value
         End Set
     End Property
 
-    Public Property Henv() As Integer
+    Public Property Henv() As Integer Implements INGEPMCDB.Henv
         Get
             ' Both Henv and Hdbc index macConstants by meConnectionID. The array must already hold
             ' an entry at that index, or an out-of-range error follows.
@@ -591,7 +591,7 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
         End Set
     End Property
 
-    Public Property Hdbc() As Integer
+    Public Property Hdbc() As Integer Implements INGEPMCDB.Hdbc
         Get
             Hdbc = Me.macConstants(Me.meConnectionID).Hdbc
         End Get

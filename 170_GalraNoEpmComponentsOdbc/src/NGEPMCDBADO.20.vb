@@ -323,7 +323,7 @@ Partial Public Class NGEPMCDBADO
 
     End Function
 
-    Public Sub ProcessProcedureParms(cProcedure As MITAREXProcedure)
+    Public Sub ProcessProcedureParms(cProcedure As MITAREXProcedure) Implements INGEPMCDB.ProcessProcedureParms
 
         If moParent.IsDistributed AndAlso Not moParent.IsServerSide Then
             'HIT THE SERVER AND RUN THE REQUEST
@@ -427,7 +427,7 @@ End Sub
 
     End Sub
 
-    Public Function DBLoadArrayDS(ByRef cTrans As MITAREXTransType, ByRef asSQLData(,) As String, ByRef iNumCols As Short, ByRef lNumRows As Integer, Optional ByRef abBinOut As Object = Nothing) As Object Implements INGEPMCDB.DBLoadArrayDS
+    Public Function DBLoadArrayDS(ByRef cTrans As MITAREXTransType, ByRef asSQLData(,) As String, ByRef iNumCols As Short, ByRef lNumRows As Integer, Optional ByRef abBinOut As Object = Nothing) As Object
         If moParent.IsDistributed AndAlso Not moParent.IsServerSide Then
             'HIT THE SERVER AND RUN THE REQUEST
             Try

@@ -13,7 +13,7 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Public Class NGEPMCDBADO
     Implements INGEPMCDB
 
-    Public Function DBLoadColumns(ByVal iIndex As Short, ByRef dtCols As Object) As Short
+    Public Function DBLoadColumns(ByVal iIndex As Short, ByRef dtCols As Object) As Short Implements INGEPMCDB.DBLoadColumns
         If moParent.IsDistributed AndAlso Not moParent.IsServerSide Then
             Try
                 moParent.RemoteDB.DBLoadColumns(iIndex, dtCols)
@@ -106,7 +106,7 @@ Partial Public Class NGEPMCDBADO
     End Function
 
 
-    Public Function DBLoadProcedureParms(ByVal sProcedureName As String) As Short
+    Public Function DBLoadProcedureParms(ByVal sProcedureName As String) As Short Implements INGEPMCDB.DBLoadProcedureParms
         Dim oParm As MITAREXProcedureParm
         Dim iRet As Short
         Dim nParms As Short
@@ -265,7 +265,7 @@ LExit:
     End Function
 
     'Build mutli-select sql from combobox list columns - exposed in dbase base class
-    Public Function DBBuildMultiSelectSQL(ByVal sColumn As String, ByVal oCtrl As Object, ByVal iKeyColumn As Short) As String
+    Public Function DBBuildMultiSelectSQL(ByVal sColumn As String, ByVal oCtrl As Object, ByVal iKeyColumn As Short) As String Implements INGEPMCDB.DBBuildMultiSelectSQL
         'Returns formatted SQL for Multi-Select lists to ensure user's input values
         '   are properly flagged
 

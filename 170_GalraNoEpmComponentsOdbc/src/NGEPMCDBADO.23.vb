@@ -30,7 +30,7 @@ Partial Public Class NGEPMCDBADO
 	Public Function GetDBConvert( _
 		ByVal sColName As String, _
 		ByVal sToDataType As String, _
-		Optional ByVal sDateFormat As String = "") As String
+		Optional ByVal sDateFormat As String = "") As String Implements INGEPMCDB.GetDBConvert
 		Dim sConvert As String = String.Empty
 
 		sToDataType = LCase(sToDataType)
@@ -94,7 +94,7 @@ Partial Public Class NGEPMCDBADO
 		ByVal sDatePart As String, _
 		ByVal sStartDate As String, _
 		ByVal sEndDate As String, _
-		Optional ByVal sFormat As String = "") ' As Variant
+		Optional ByVal sFormat As String = "") Implements INGEPMCDB.GetDBDateDiff ' As Variant
 		On Error GoTo hError
 		Dim vResult As Object = String.Empty
 
@@ -118,7 +118,7 @@ hError:
 	''' But, calling code must append " ESCAPE '!' " to the WHERE clause of the SQL statement. 
 	''' </summary>
 	Public Function GetDBLikeStmtUnderscoreEscapeChar( _
-		ByVal sText As String) As String
+		ByVal sText As String) As String Implements INGEPMCDB.GetDBLikeStmtUnderscoreEscapeChar
 		On Error GoTo hError
 
 		If DBMS = DBMSList.ngOracle Then
@@ -135,7 +135,7 @@ hError:
 	End Function
 
 	Public Function GetDBFunctionCall( _
-	ByVal sFunctionName As String) As String
+	ByVal sFunctionName As String) As String Implements INGEPMCDB.GetDBFunctionCall
 
 		If DBMS = DBMSList.ngOracle Then ' return Oracle statement
 			GetDBFunctionCall = sFunctionName
@@ -148,7 +148,7 @@ hError:
 	End Function
 
 	Public Function GetDBTopLimit( _
-	ByVal ePref As GalraNo.Epm.Components.App.PreferenceKeyID) As String
+	ByVal ePref As GalraNo.Epm.Components.App.PreferenceKeyID) As String Implements INGEPMCDB.GetDBTopLimit
 		Dim [sTop] As String = String.Empty
 		Dim sTopLimit As String = String.Empty
 		Dim iTop As Short
@@ -174,7 +174,7 @@ hError:
 	Public Function GetDBDatePart( _
 		ByVal sDatePart As String, _
 		ByVal sDate As String, _
-		ByVal sFormat As String) ' As Variant
+		ByVal sFormat As String) Implements INGEPMCDB.GetDBDatePart ' As Variant
 		On Error GoTo hError
 		Dim vResult As Object = String.Empty
 
@@ -201,7 +201,7 @@ hError:
 		ByVal sDatePart As String, _
 		ByVal iNum As Short, _
 		ByVal sDate As String, _
-		Optional ByVal sFormat As String = "") ' As Variant
+		Optional ByVal sFormat As String = "") Implements INGEPMCDB.GetDBDateAdd ' As Variant
 		On Error GoTo hError
 		Dim vResult As Object = String.Empty
 
@@ -228,7 +228,7 @@ hError:
 		ByVal sDatePart As String, _
 		ByVal sColName As String, _
 		ByVal sDate As String, _
-		Optional ByVal sFormat As String = "") ' As Variant
+		Optional ByVal sFormat As String = "") Implements INGEPMCDB.GetDBDateAddCol ' As Variant
 		On Error GoTo hError
 		Dim vResult As Object = String.Empty
 
@@ -251,7 +251,7 @@ hError:
 		Exit Function
 	End Function
 
-	Public Function GetLoggedOnEPMUsersCount() As Integer
+	Public Function GetLoggedOnEPMUsersCount() As Integer Implements INGEPMCDB.GetLoggedOnEPMUsersCount
 		On Error GoTo hError
 		Dim vArray(,) As String = Nothing
 		Dim rTrans As New MITAREXTransType, iArrayStart As Short, iArrayCount As Integer, rc As Short
@@ -313,7 +313,7 @@ hError:
 	End Function
 
 	Public Function GetDBIsBlankOrNull( _
-		ByVal sColumnName As String) As String
+		ByVal sColumnName As String) As String Implements INGEPMCDB.GetDBIsBlankOrNull
 
 		If DBMS = DBMSList.ngOracle Then ' Oracle
 			' Oracle stores '' as NULL, so IS NULL covers blanks. SQL Server needs ISNULL to
@@ -326,7 +326,7 @@ hError:
 	End Function
 
 	Public Function GetDBIsNotBlankOrNull( _
-		ByVal sColumnName As String) As String
+		ByVal sColumnName As String) As String Implements INGEPMCDB.GetDBIsNotBlankOrNull
 
 		If DBMS = DBMSList.ngOracle Then ' Oracle
 			GetDBIsNotBlankOrNull = "( " & sColumnName & " IS NOT NULL ) "
@@ -336,7 +336,7 @@ hError:
 		Exit Function
 	End Function
 
-	Public Function GetSysInfoValue(ByVal sColumn As String) As String
+	Public Function GetSysInfoValue(ByVal sColumn As String) As String Implements INGEPMCDB.GetSysInfoValue
 		On Error GoTo hError
 		Dim sSysValue As String = String.Empty
 		Dim vArray(,) As String = Nothing
@@ -416,7 +416,7 @@ hError:
 	''' the document is extracted into the cache and can then be viewed, printed, or emailed.</remarks>
 	Public Function GetCacheKey(ByVal sImageTable As String,
 								ByVal sKeyColName As String,
-								ByVal sImageId As String) As String
+								ByVal sImageId As String) As String Implements INGEPMCDB.GetCacheKey
 		Dim vRow_ts As String = String.Empty
 		Dim sTsKey As String = String.Empty
 		Dim sSql As String = String.Empty
@@ -450,7 +450,7 @@ hError:
 
 	Public Function GetDBFieldIsStringOrNull(
 		ByVal sField As String,
-		ByVal sValue As String) As String
+		ByVal sValue As String) As String Implements INGEPMCDB.GetDBFieldIsStringOrNull
 		If DBMS = DBMSList.ngOracle Then
 			' In VB, "" also equals vbNullString, so an empty value on Oracle gives IS NULL.
 			' On SQL Server an empty value matches both NULL and ''.
@@ -467,7 +467,7 @@ hError:
 	Public Function Attempt(
 			ByVal iResultCode As Short,
 			ByVal sError As String,
-			ByVal iCritical As Short) As Short
+			ByVal iCritical As Short) As Short Implements INGEPMCDB.Attempt
 
 	End Function
 

@@ -37,7 +37,7 @@ Partial Public Class NGEPMCDBADO
 
         ' Checking a statement counts as activity. The logout timer is set to Timer, the
         ' seconds since midnight, unless the bypass flag is set.
-        If gbLogoutBypassFlag = False Then glLogoutTimer = Timer
+        If gbLogoutBypassFlag = False Then glLogoutTimer = DateAndTime.Timer
 
         Select Case DBMS
             Case DBMSList.ngOracle
@@ -192,7 +192,7 @@ CatchAll:
 
 #Region " DBConnect"
 
-    Private Function DBConnect(ByVal hWnd As Object, ByVal sODBCSectionName As String, ByVal bFirstPass As Boolean, Optional ByVal sConnectionString As String = Nothing) As Short
+    Private Function DBConnect(ByVal hWnd As Object, ByVal sODBCSectionName As String, Optional ByVal bFirstPass As Boolean = False, Optional ByVal sConnectionString As String = Nothing) As Short
         Dim iReturn As Short = -1
         Dim lRows As Integer
         Dim aryData(,) As String = Nothing
@@ -377,11 +377,11 @@ sysexit:
 
 #Region " DBDescribeError"
 
-    Public Function DBDescribeError(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sError As String, ByRef lNative As Integer) As Short
+    Public Function DBDescribeError(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sError As String, ByRef lNative As Integer) As Short Implements INGEPMCDB.DBDescribeError
         DBDescribeError = 0
     End Function
 
-    Public Function DBDescribeErrorCode(ByVal lError As Integer) As Integer Implements GalraNo.Epm.Components.App.INGEPMCDB.DBDescribeErrorCode
+    Public Function DBDescribeErrorCode(ByVal lError As Integer) As Integer
         ' Codes are mapped by meDBMS, and every DBMS other than Oracle uses the SQL Server
         ' table below. Codes that are not listed come back unchanged.
         Select Case meDBMS

@@ -16,7 +16,7 @@ Partial Public Class NGEPMCDBADO
 #Region " Methods "
 
 #Disable Warning BC40000 ' Type or member is obsolete
-    Public Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String) As Short
+    Public Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String) As Short Implements INGEPMCDB.DBEndTrans
         If moParent.IsDistributed Then
             If Not moParent.IsServerSide Then
                 Try
@@ -66,7 +66,7 @@ Partial Public Class NGEPMCDBADO
 
 
 #Disable Warning BC40000 ' Type or member is obsolete
-    Public Function DBExecDirect(ByVal lHstmt As Integer, ByVal sSQL As String, ByVal sError As String) As Short
+    Public Function DBExecDirect(ByVal lHstmt As Integer, ByVal sSQL As String, ByVal sError As String) As Short Implements INGEPMCDB.DBExecDirect
 #Enable Warning BC40000 ' Type or member is obsolete
         If moParent.IsDistributed Then
             If Not moParent.IsServerSide Then
@@ -97,14 +97,13 @@ Partial Public Class NGEPMCDBADO
     Private Function SqlDbRowCount(ByVal lHstmt As Integer) As Short
         Dim iReturn As Int32
 
-        DbRowCount(lHstmt)
         ' The Int32 is narrowed to Short, so a value above 32767 throws an overflow.
-        iReturn = LastAffectRows
+        iReturn = DBRowCount(lHstmt)
 
         Return iReturn
     End Function
 
-    Public Function DBRowCount(ByVal lHstmt As Integer) As Short
+    Public Function DBRowCount(ByVal lHstmt As Integer) As Short Implements INGEPMCDB.DBRowCount
         Dim rc As Int32
         Dim iReturn, iTmp, Tmpiresult As Integer
 

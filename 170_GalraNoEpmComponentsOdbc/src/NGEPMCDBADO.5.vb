@@ -28,7 +28,7 @@ Partial Public Class NGEPMCDBADO
 
 #Region " Methods "
 
-    Public Function DBExecManyTS(ByRef acTransTS() As MITAREXTransTSType, Optional ByVal bShowStatus As Boolean = False, Optional ByVal bThrowEx As Boolean = False) As Short
+    Public Function DBExecManyTS(ByRef acTransTS() As MITAREXTransTSType, Optional ByVal bShowStatus As Boolean = False, Optional ByVal bThrowEx As Boolean = False) As Short Implements INGEPMCDB.DBExecManyTS
         Dim lErrorChecklMMsg As Integer
 
         Dim bPrevSuppressMessageBox As Boolean

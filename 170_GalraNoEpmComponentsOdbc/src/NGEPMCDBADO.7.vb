@@ -21,7 +21,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 #Region " Public Database Functions "
 
 	'----------------------------------------------------------------------------------
-	Public Function DBGetDateTime(ByVal sFormat As String) As String
+	Public Function DBGetDateTime(ByVal sFormat As String) As String Implements INGEPMCDB.DBGetDateTime
 		'----------------------------------------------------------------------------------
 		'Description: Returns the internal database date/time in the requested format
 		'Parameters: sFormat - String format to use in format
@@ -245,7 +245,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 	End Function
 
 	'----------------------------------------------------------------------------------
-	Public Function DBGetKey2(ByVal sKeyID As String) As String
+	Public Function DBGetKey2(ByVal sKeyID As String) As String Implements INGEPMCDB.DBGetKey2
 		'----------------------------------------------------------------------------------
 		'Description: Get a semi-unique key based on passed in ID and current date/time
 		'             This routine is designed to get a key for data entry of unique identifiers
@@ -343,7 +343,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 		DBGetKey2 = sKeyID & sKey
 	End Function
 	'----------------------------------------------------------------------------------
-	Public Function DBGetMasterIndex(ByVal sCodeKey As String, ByVal sTableType As String) As Short
+	Public Function DBGetMasterIndex(ByVal sCodeKey As String, ByVal sTableType As String) As Short Implements INGEPMCDB.DBGetMasterIndex
 		'----------------------------------------------------------------------------------
 		'Description: Finds the index in the master table list for the passed code
 		'Parameters: sKey - Code/Table Name to Search for, sType - Table Type (CT or ML)
@@ -401,7 +401,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 	End Function
 
 
-	Function DBGetNativeSQL(ByVal sInput As String) As String
+	Function DBGetNativeSQL(ByVal sInput As String) As String Implements INGEPMCDB.DBGetNativeSQL
 		Dim sFinalSql As String
 
 		If mDbCommand Is Nothing Then Return String.Empty
@@ -434,7 +434,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 		End Try
 	End Function
 	'----------------------------------------------------------------------------------
-	Public Function DBGetUpdateSignature() As String
+	Public Function DBGetUpdateSignature() As String Implements INGEPMCDB.DBGetUpdateSignature
 		'----------------------------------------------------------------------------------
 		'Description: Returns an update signature - the standard statement to build the
 		'             set Modified_By='NGL',Modify_Timestamp=getdate() clause
@@ -452,7 +452,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 	End Function
 
 	'----------------------------------------------------------------------------------
-	Public Function DBGetTimeStamp(ByVal cTransTS As MITAREXTransTSType, ByVal sMode As String) As Short
+	Public Function DBGetTimeStamp(ByVal cTransTS As MITAREXTransTSType, ByVal sMode As String) As Short Implements INGEPMCDB.DBGetTimeStamp
 		'----------------------------------------------------------------------------------
 		'Description: Gets a timestamp from the requested table/where clause.
 		'Parameters:cTransTS - input table name and where clause for timestamp,output - timestamp and / or #rows / user / null BLOB flag (if single) to return
@@ -591,7 +591,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 		DBGetTimeStamp = iRetcode  'check for fatal error
 
 	End Function
-	Public Sub ExecuteNonQueryOneParameter(ByVal abValue() As Byte, ByVal iCurrSize As Integer)
+	Public Sub ExecuteNonQueryOneParameter(ByVal abValue() As Byte, ByVal iCurrSize As Integer) Implements INGEPMCDB.ExecuteNonQueryOneParameter
 		Try
 
 			Dim par As DbParameter
@@ -721,7 +721,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 #Region " Public Database Summary Routines "
 
 	'----------------------------------------------------------------------------------
-	Public Function DBGetZipData(ByVal oTrans() As Object, ByVal sZip As String, ByVal iFields As Short) As Short
+	Public Function DBGetZipData(ByVal oTrans() As Object, ByVal sZip As String, ByVal iFields As Short) As Short Implements INGEPMCDB.DBGetZipData
 		'----------------------------------------------------------------------------------
 		'Description: Retrieves Zip Code data generated in part from Zip Update Attributes
 		'Parameters: sZip - Zip Code to search on, iFields - # of fields to return, oTrans - db transaction attributes

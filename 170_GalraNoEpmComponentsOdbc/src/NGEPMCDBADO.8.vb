@@ -25,7 +25,7 @@ Partial Public Class NGEPMCDBADO
     ''' returns the last status obtained.
     ''' </summary>
     Public Function DBInitEnvironment(Optional ByVal oFrm As Object = Nothing, Optional ByVal bSkipMasters As Boolean = False,
-                                Optional ByVal sConnectionString As String = Nothing) As Short
+                                Optional ByVal sConnectionString As String = Nothing) As Short Implements INGEPMCDB.DBInitEnvironment
 
         'Get the Windows usage [Must be before "ReadIniSettings"]
         'Changed: Don't default an invalid value-force a valid value to be there.
@@ -184,7 +184,7 @@ Partial Public Class NGEPMCDBADO
 	''' Like DBInitEnvironment, but the DSN comes from the caller. It loads no preferences, masters
 	''' or image DSN, and connects only when both handles are still 0.
 	''' </summary>
-	Public Function DBInitDSN(ByVal sDSN As String, Optional ByVal sDBUser As String = "", Optional ByVal sDBPassword As String = "") As Short
+	Public Function DBInitDSN(ByVal sDSN As String, Optional ByVal sDBUser As String = "", Optional ByVal sDBPassword As String = "") As Short Implements INGEPMCDB.DBInitDSN
 		Dim iSQLReturn As Short
         Dim sUserName As New VB6.FixedLengthString(255)
 		Dim iRetVal As Integer   'Return value from registry functions
@@ -258,7 +258,7 @@ Partial Public Class NGEPMCDBADO
 	''' Loads site identity, replication role, image storage and payment limit. Without exactly one
 	''' sys_info row, only local_site_info is read and images stay on the same DSN.
 	''' </summary>
-	Public Sub ReadSystemPreferences()
+	Public Sub ReadSystemPreferences() Implements INGEPMCDB.ReadSystemPreferences
 		Dim rc As MITAREXTransType
 		Dim sReceiveArray(,) As String = Nothing
         Dim iReceiveMaxCols As Short
@@ -279,7 +279,7 @@ Partial Public Class NGEPMCDBADO
                        "isnull(epm_pay_entry_acct_limit,0), " &
                        "report_read_unc_ind, " &
                        "single_signon_parms "
-            .set_FormatCol(12, TransTypeFormat.mmFormatLongText)
+            .FormatCol(12) = TransTypeFormat.mmFormatLongText
         End With
 
         iSQLReturn = DBLoadArray(rc, sReceiveArray, iReceiveMaxCols, iReceiveMaxRows, Nothing)
@@ -573,7 +573,7 @@ Partial Public Class NGEPMCDBADO
         For i = 1 To iOrigCols
             ' j advances only after a column's last entry, so the same format is read for all of a
             ' column's entries. Mod 1000 keeps only the base type.
-            Select Case (cTrans.get_FormatCol(j) Mod 1000)
+            Select Case (cTrans.FormatCol(j) Mod 1000)
                 Case TransTypeColumns.mmColBigInt, TransTypeColumns.mmColLongInt 'Long Integer - Numeric w/out decimal
                     If iLastTableRef = 6 Then
                         bSetFlags = True

@@ -22,7 +22,7 @@ Partial Public Class NGEPMCDBADO
     ''' table. Any other prefix leaves the control untouched. Column 4 of a cached row is the hidden
     ''' flag; rows with "Y" are skipped unless bShowHiddenItems is True.
     ''' </summary>
-    Function DBLoadCodeListFile(ByVal cCtrl As Object, ByVal sCodeListFile As String, ByVal iFormat As Integer, Optional ByVal bShowHiddenItems As Boolean = False) As Short
+    Function DBLoadCodeListFile(ByVal cCtrl As Object, ByVal sCodeListFile As String, ByVal iFormat As Integer, Optional ByVal bShowHiddenItems As Boolean = False) As Short Implements INGEPMCDB.DBLoadCodeListFile
 
         Dim tTrans As New MITAREXTransType
 
@@ -233,7 +233,7 @@ Partial Public Class NGEPMCDBADO
 
                                 'modification on 9/1/2007 for enterprise dropdown
                                 If bIsEnterpriseUDList Then
-                                    If QPTrim(MasterLists(6, iMLRow)) = EnterpriseID Then
+                                    If QPTrim(MasterLists(6, iMLRow)) = mcMisc.EnterpriseID Then
                                         If bShowHiddenItems = True Then
                                             cCtrl.Items.Add(QPTrim(MasterLists(3, iMLRow)) & vbTab & QPTrim(MasterLists(4, iMLRow)) & vbTab & QPTrim(MasterLists(2, iMLRow)))
                                         Else
@@ -245,7 +245,7 @@ Partial Public Class NGEPMCDBADO
                                         End If
                                     End If
                                 Else    'end modification on 9/1/2007 for enterprise dropdown
-                                    If (Not bIsPracticeUDList) Or (bIsPracticeUDList AndAlso QPTrim(MasterLists(5, iMLRow)) = PracticeID) Then
+                                    If (Not bIsPracticeUDList) Or (bIsPracticeUDList AndAlso QPTrim(MasterLists(5, iMLRow)) = mcMisc.PracticeID) Then
                                         If bShowHiddenItems = True Then
                                             cCtrl.Items.Add(QPTrim(MasterLists(3, iMLRow)) & vbTab & QPTrim(MasterLists(4, iMLRow)) & vbTab & QPTrim(MasterLists(2, iMLRow)))
                                         Else
@@ -273,7 +273,7 @@ Partial Public Class NGEPMCDBADO
                             For iMLRow = matMLIndex(iIndex).iStart To matMLIndex(iIndex).iEnd
                                 'modification on 9/1/2007 for enterprise dropdown
                                 If bIsEnterpriseUDList Then
-                                    If QPTrim(MasterLists(6, iMLRow)) = EnterpriseID Then
+                                    If QPTrim(MasterLists(6, iMLRow)) = mcMisc.EnterpriseID Then
                                         If bShowHiddenItems = True Then
                                             cCtrl.ListItems.Add( , , QPTrim(MasterLists(2, iMLRow)), , , , , , QPTrim(MasterLists(4, iMLRow)) & vbTab & QPTrim(MasterLists(3, iMLRow)))
                                         Else
@@ -283,7 +283,7 @@ Partial Public Class NGEPMCDBADO
                                     End If
                                 Else      'end  modification for enterprise dropdown
                                     'Display all rows except those that have code list hidden
-                                    If (Not bIsPracticeUDList) Or (bIsPracticeUDList AndAlso QPTrim(MasterLists(5, iMLRow)) = PracticeID) Then
+                                    If (Not bIsPracticeUDList) Or (bIsPracticeUDList AndAlso QPTrim(MasterLists(5, iMLRow)) = mcMisc.PracticeID) Then
                                         If bShowHiddenItems = True Then
                                             cCtrl.ListItems.Add( , , QPTrim(MasterLists(2, iMLRow)), , , , , , QPTrim(MasterLists(4, iMLRow)) & vbTab & QPTrim(MasterLists(3, iMLRow)))
                                         Else
@@ -321,7 +321,7 @@ Partial Public Class NGEPMCDBADO
 
                                 'modification on 9/1/2007 for enterprise dropdown
                                 If bIsEnterpriseUDList Then
-                                    If QPTrim(MasterLists(6, iMLRow)) = EnterpriseID Then
+                                    If QPTrim(MasterLists(6, iMLRow)) = mcMisc.EnterpriseID Then
                                         If bShowHiddenItems = True Then
                                             ' With hidden rows shown, this layout joins the flag
                                             ' and column 3 with ";" inside the second tab field,
@@ -336,7 +336,7 @@ Partial Public Class NGEPMCDBADO
                                         End If
                                     End If
                                 Else    'end modification on 9/1/2007 for enterprise dropdown
-                                    If (Not bIsPracticeUDList) Or (bIsPracticeUDList AndAlso QPTrim(MasterLists(5, iMLRow)) = PracticeID) Then
+                                    If (Not bIsPracticeUDList) Or (bIsPracticeUDList AndAlso QPTrim(MasterLists(5, iMLRow)) = mcMisc.PracticeID) Then
                                         If bShowHiddenItems = True Then
                                             cCtrl.Items.Add(QPTrim(MasterLists(2, iMLRow)) & vbTab & QPTrim(MasterLists(4, iMLRow)) & ";" & QPTrim(MasterLists(3, iMLRow)))
                                         Else
@@ -459,7 +459,7 @@ Partial Public Class NGEPMCDBADO
                         ElseIf sPrefix = "PM" Then
                             ' Quotes in PracticeID are doubled to keep the literal intact: a'b
                             ' becomes 'a''b'.
-                            tTrans.Where = "WHERE practice_id = '" & Replace(PracticeID, "'", "''") & "' AND delete_ind = 'N' "
+                            tTrans.Where = "WHERE practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' AND delete_ind = 'N' "
                         End If
 
                         tTrans.FormatCol(1) = iFormat

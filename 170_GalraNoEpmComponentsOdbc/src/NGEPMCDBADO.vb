@@ -275,7 +275,7 @@ Partial Public Class NGEPMCDBADO
     End Sub
 
 
-    Public Function GetDatabaseClient() As GalraNo.Data.DatabaseClient
+    Public Function GetDatabaseClient() As GalraNo.Data.DatabaseClient Implements INGEPMCDB.GetDatabaseClient
         Dim oRet As GalraNo.Data.DatabaseClient = Nothing
 
         ' One client is cached per connection slot. The first call for a slot creates the client,
@@ -291,7 +291,7 @@ Partial Public Class NGEPMCDBADO
     End Function
 
 
-    Public Function CreateTempTableConversion(ByRef sTableName As String, ByVal sTableNamePrefix As String) As String
+    Public Function CreateTempTableConversion(ByRef sTableName As String, ByVal sTableNamePrefix As String) As String Implements INGEPMCDB.CreateTempTableConversion
         '****  inputs  **** assumes DBLibObject collection is set
         '       sTableName  - Optional if wanting to create one, leave as empty string
         '       sTableNamePrefix
@@ -332,7 +332,7 @@ Partial Public Class NGEPMCDBADO
 
 #Region " DBMS to DBMS Conversion Subs  "
 
-    Public Function GetTempTableName(ByVal sTableName As String, ByVal sTableNamePrefix As String) As String
+    Public Function GetTempTableName(ByVal sTableName As String, ByVal sTableNamePrefix As String) As String Implements INGEPMCDB.GetTempTableName
 
         '***  inputs  **** assumes DBLibObject collection is set
         '       sTableName  - Optional if wanting to create one, leave as empty string
@@ -365,7 +365,7 @@ Partial Public Class NGEPMCDBADO
 
     End Function
 
-    Public Function OracleUpdateStatementConversion(ByVal sUpdateStatement As String, ByVal sDelimit As String) As String
+    Public Function OracleUpdateStatementConversion(ByVal sUpdateStatement As String, ByVal sDelimit As String) As String Implements INGEPMCDB.OracleUpdateStatementConversion
         Dim iSourceEndPos As Short
         Dim iSrcStartPos As Short
         Dim iDestStartPos As Short
@@ -455,7 +455,7 @@ Partial Public Class NGEPMCDBADO
 
     End Function
 
-    Public Function CreateTempTableOnCommitPreserveRows() As String
+    Public Function CreateTempTableOnCommitPreserveRows() As String Implements INGEPMCDB.CreateTempTableOnCommitPreserveRows
 
         If DBMS = DBMSList.ngOracle Then
             Return (" ON COMMIT PRESERVE ROWS ")
@@ -466,7 +466,7 @@ Partial Public Class NGEPMCDBADO
     End Function
 
 
-    Public Function CreateIndexConversion(ByVal bUnique As Boolean, ByVal bClustered As Boolean) As String
+    Public Function CreateIndexConversion(ByVal bUnique As Boolean, ByVal bClustered As Boolean) As String Implements INGEPMCDB.CreateIndexConversion
         Dim sTemp As String = String.Empty
 
         '****  inputs  **** assumes DBLibObject collection is set
@@ -495,7 +495,7 @@ Partial Public Class NGEPMCDBADO
 
     End Function
 
-    Public Function GetGUIDFunctionName() As String
+    Public Function GetGUIDFunctionName() As String Implements INGEPMCDB.GetGUIDFunctionName
 
         '- returns the function name that creates a GUID in the back end
 
@@ -512,7 +512,7 @@ Partial Public Class NGEPMCDBADO
 
     End Function
 
-    Public Function CreateGUID() As String
+    Public Function CreateGUID() As String Implements INGEPMCDB.CreateGUID
 
         'there is no GUID's in VBA, instead of wraping VB 6 API call the built in .NET version is used for the same purpose.
 
@@ -520,14 +520,14 @@ Partial Public Class NGEPMCDBADO
 
     End Function
 
-    Public Sub DBAddComboDeselect(ByVal cCtrl As Object)
+    Public Sub DBAddComboDeselect(ByVal cCtrl As Object) Implements INGEPMCDB.DBAddComboDeselect
 
         '- adds the "none" item to the combobox in case user wants to deselect item
         cCtrl.ListItems.Add(, , ngComboDeselectItem, , , , , , )
 
     End Sub
 
-    Public Function DBCheckComboDeselect(ByVal cCtrl As Object) As Boolean
+    Public Function DBCheckComboDeselect(ByVal cCtrl As Object) As Boolean Implements INGEPMCDB.DBCheckComboDeselect
 
         Dim bRet As Boolean
 

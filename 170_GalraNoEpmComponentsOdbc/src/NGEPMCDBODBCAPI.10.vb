@@ -29,7 +29,7 @@ Partial Public Class NGEPMCDBODBCAPI
 	''' the last DBLoadArray result. sTableType is trimmed and uppercased first, so case and
 	''' surrounding blanks do not matter.
 	''' </summary>
-	Public Function DBRefreshMasters(ByVal sTableType As String) As Short
+	Public Function DBRefreshMasters(ByVal sTableType As String) As Short Implements INGEPMCDB.DBRefreshMasters
 		' **************************************************************
 		' Purpose: This routine refresh the code tables or the master
 		'          lists based on the value of the table type parameter.
@@ -273,7 +273,7 @@ DBRefreshMastersExit:
 		otTransTS = Nothing
 	End Function
 
-	Public Function DBSetMaxLengths(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef dtSchemaOut As Object = Nothing) As Short
+	Public Function DBSetMaxLengths(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef dtSchemaOut As Object = Nothing) As Short Implements INGEPMCDB.DBSetMaxLengths
 		'********************************************************************************************
 		'Description:  This function will set the MaxLength property for the passed controls in oTrans.
 		'			   The cTrans.columns gets parsed and used as an index into mcolDBColumns, where
@@ -432,7 +432,7 @@ DBSetMaxLengthsError:
 
 	End Function
 
-    Public Function DBStartTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String, ByVal sSQL As String, ByRef iNumCols As Short) As Short
+    Public Function DBStartTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String, ByVal sSQL As String, ByRef iNumCols As Short) As Short Implements INGEPMCDB.DBStartTrans
         '********************************************************************************************
         'Description:  This function will execute a query and set the count of columns retrieved.
 
@@ -472,7 +472,7 @@ DBStartTransExit:
         DBStartTrans = iRetCode
     End Function
 
-    Public Function LoadSPResultsArray(ByRef cTrans As MITAREXTransType, ByRef asSQLData(,) As String, ByRef iNumCols As Short, ByRef lNumRows As Integer, ByVal sTable As String) As Short
+    Public Function LoadSPResultsArray(ByRef cTrans As MITAREXTransType, ByRef asSQLData(,) As String, ByRef iNumCols As Short, ByRef lNumRows As Integer, ByVal sTable As String) As Short Implements INGEPMCDB.LoadSPResultsArray
 		'**************************************************************************************************
 		'
 		'Purpose: Returns the SQL output from a stored procedure into an array
@@ -549,11 +549,11 @@ DBStartTransExit:
 		LoadSPResultsArray = lRetVal
 
 	End Function
-    Public Function LoadSPResultsArrayDS(ByRef cTrans As MITAREXTransType, ByRef asSQLData(,) As String, ByRef iNumCols As Short, ByRef lNumRows As Integer, ByVal sTable As String) As Object
+    Public Function LoadSPResultsArrayDS(ByRef cTrans As MITAREXTransType, ByRef asSQLData(,) As String, ByRef iNumCols As Short, ByRef lNumRows As Integer, ByVal sTable As String) As Object Implements INGEPMCDB.LoadSPResultsArrayDS
         'just a place holder to get code to compile
         Return Nothing
     End Function
-    Public Function LoadSPResultsObject(ByVal oTrans As Object, ByRef cTrans As MITAREXTransType, ByRef iNumCols As Short, ByRef lNumRows As Integer, ByVal sTable As String) As Short
+    Public Function LoadSPResultsObject(ByVal oTrans As Object, ByRef cTrans As MITAREXTransType, ByRef iNumCols As Short, ByRef lNumRows As Integer, ByVal sTable As String) As Short Implements INGEPMCDB.LoadSPResultsObject
 		'**************************************************************************************************
 		'
 		'Purpose: Returns the SQL output from a stored procedure into an object
@@ -640,7 +640,7 @@ DBStartTransExit:
 	''' varchar2(4000)) on commit preserve rows". sColumns is passed by value, so the column list
 	''' built below never reaches the caller.
 	''' </summary>
-	Public Function GetTempTableCreate(ByVal sTable As String, ByVal iNumCols As Short, ByVal sColumns As String)
+	Public Function GetTempTableCreate(ByVal sTable As String, ByVal iNumCols As Short, ByVal sColumns As String) Implements INGEPMCDB.GetTempTableCreate
 
 		Dim iCT As Short
 		Dim sTempTrans As String = String.Empty

@@ -10,7 +10,7 @@ Partial Public Class NGEPMCDBODBCAPI
 	Implements INGEPMCDB
 
 	'UPGRADE_NOTE: Code was upgraded to preserve the synchronization object. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
-	Function DBTransMulti(ByVal oTrans As Object, ByRef cTrans As MITAREXTransType, ByRef iNumCols As Short, ByRef lNumRows As Integer) As Short
+	Function DBTransMulti(ByVal oTrans As Object, ByRef cTrans As MITAREXTransType, ByRef iNumCols As Short, ByRef lNumRows As Integer) As Short Implements INGEPMCDB.DBTransMulti
 
 		Dim iMsgReply As Short 'UPGRADE_WARNING: Lower bound of array a was changed from 1 to 0. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="0F1C9BE1-1D3C-4B54-9DE1-08EF73808201"'
 		Dim k As Short
@@ -78,7 +78,7 @@ Partial Public Class NGEPMCDBODBCAPI
 
 	End Function
 
-	Function DBTransSingle(ByVal oTrans As Object(), ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short
+	Function DBTransSingle(ByVal oTrans As Object(), ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short Implements INGEPMCDB.DBTransSingle
 
 		Dim iMsgReply As Short 'Message Reply
 		Dim lRows As Integer

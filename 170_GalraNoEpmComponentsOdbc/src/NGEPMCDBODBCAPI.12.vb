@@ -9,7 +9,7 @@ Imports Microsoft.VisualBasic.Compatibility
 #End Region
 
 Partial Public Class NGEPMCDBODBCAPI
-    Inherits INGEPMCDB
+    Implements INGEPMCDB
 
 #Region " Declares "
 
@@ -30,7 +30,7 @@ Partial Public Class NGEPMCDBODBCAPI
     '*          other - SQL failed
     '*
     '*****************************************************************************************
-    Public Function DBTransText(ByVal oTrans As Object, ByRef cTrans As MITAREXTransType) As Short
+    Public Function DBTransText(ByVal oTrans As Object, ByRef cTrans As MITAREXTransType) As Short Implements INGEPMCDB.DBTransText
         '
         Dim lsSave As String = String.Empty
         Dim lsPrivateTrans As String = String.Empty
@@ -73,7 +73,7 @@ Partial Public Class NGEPMCDBODBCAPI
                         lsPrivateTrans = cTrans.Trans
                     Else
                         Select Case Me.meDBMS
-                            Case DBMSList.mmSQLServer
+                            Case DBMSList.ngSqlServer
                                 lsPrivateTrans = cTrans.Trans & " " & cTrans.Columns & "," & lsPTrans & "modify_timestamp from " & cTrans.Table & " " & cTrans.Where & " " & cTrans.OrderBy
                             Case Else
                                 lsPrivateTrans = cTrans.Trans & " " & cTrans.Columns & "," & lsPTrans & "row_timestamp from " & cTrans.Table & " " & cTrans.Where & " " & cTrans.OrderBy
@@ -260,7 +260,7 @@ Partial Public Class NGEPMCDBODBCAPI
     End Function
 #End Region
 
-    Public Sub DBMousePointer(ByVal bMode As Boolean, ByVal iSavePointer As Integer)
+    Public Sub DBMousePointer(ByVal bMode As Boolean, ByVal iSavePointer As Integer) Implements INGEPMCDB.DBMousePointer
         '*
         '*      NOTE: If we used a stack-like push/pop mechanism to control
         '*      global cursor state, it might be possible to just call:

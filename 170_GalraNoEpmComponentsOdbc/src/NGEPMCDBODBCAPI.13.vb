@@ -605,18 +605,18 @@ DBCounter_Error:
 
 #Region "Support functions"
 
-    Public Function GetTempFilePath() As String
+    Public Function GetTempFilePath() As String Implements INGEPMCDB.GetTempFilePath
         Dim Res As Integer
         Dim Buffer As New Compatibility.VB6.FixedLengthString(255)
         Res = GetTempPath(255, Buffer.Value)
 
         ' This relies on the API leaving a null terminator inside the 255 characters. Without
         ' one, InStr returns 0 and Left$ receives -1.
-        GetTempFilePath = Trim(Left$(Buffer.Value, InStr(Buffer.Value, Chr$(0)) - 1))
+        GetTempFilePath = Trim(Left$(Buffer.Value, InStr(Buffer.Value, Chr(0)) - 1))
 
     End Function
 
-    Public Function GetTempFile() As String
+    Public Function GetTempFile() As String Implements INGEPMCDB.GetTempFile
         Dim Res As Integer
         Dim Buffer As New Compatibility.VB6.FixedLengthString(255)
         Dim Buffer2 As New Compatibility.VB6.FixedLengthString(255)
@@ -628,26 +628,26 @@ DBCounter_Error:
         ' It uses only the first three characters of the prefix.
         Res = GetTempFileName(Buffer2.Value, ngNonCacheTempFilePrefix, 0, Buffer.Value)
 
-        GetTempFile = Trim(Left$(Buffer.Value, InStr(Buffer.Value, Chr$(0)) - 1))
+        GetTempFile = Trim(Left$(Buffer.Value, InStr(Buffer.Value, Chr(0)) - 1))
 
     End Function
 
-    Public Function GetTempDir() As String
+    Public Function GetTempDir() As String Implements INGEPMCDB.GetTempDir
         Dim Res As Integer
         Dim Buffer As New Compatibility.VB6.FixedLengthString(255)
 
         Res = GetTempPath(255, Buffer.Value)
 
-        GetTempDir = Trim(Left$(Buffer.Value, InStr(Buffer.Value, Chr$(0)) - 1))
+        GetTempDir = Trim(Left$(Buffer.Value, InStr(Buffer.Value, Chr(0)) - 1))
     End Function
 
-    Public Function GetWinDir() As String
+    Public Function GetWinDir() As String Implements INGEPMCDB.GetWinDir
         Dim Res As Integer
         Dim Buffer As New Compatibility.VB6.FixedLengthString(255)
 
         Res = GetWindowsDirectory(Buffer.Value, 144)
 
-        GetWinDir = Trim(Left$(Buffer.Value, InStr(Buffer.Value, Chr$(0)) - 1))
+        GetWinDir = Trim(Left$(Buffer.Value, InStr(Buffer.Value, Chr(0)) - 1))
     End Function
 
     Private Function ReadBinaryFromFile(ByVal cCtrl As Object, ByVal sFile As String) As Short

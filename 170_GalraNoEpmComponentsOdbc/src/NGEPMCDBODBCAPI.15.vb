@@ -25,7 +25,7 @@ Partial Public Class NGEPMCDBODBCAPI
 	''
 
 #Region "DBWriteBinary"
-	Public Function DBWriteBinary(ByVal sTrans As String, ByVal sImageID As String, ByVal sFile As String, Optional ByVal bCacheInd As Boolean = False, Optional ByVal bSuppressStatus As Boolean = False)
+	Public Function DBWriteBinary(ByVal sTrans As String, ByVal sImageID As String, ByVal sFile As String, Optional ByVal bCacheInd As Boolean = False, Optional ByVal bSuppressStatus As Boolean = False) Implements INGEPMCDB.DBWriteBinary
 		Dim lHstmt As Integer
 		Dim atData() As Byte
 		Dim sSQL As String = String.Empty
@@ -584,7 +584,7 @@ PROC_EXIT:
 		Next iParmCnt
 	End Sub
 
-	Public Function DBDropTempTable(ByVal sTableName As String) As Short
+	Public Function DBDropTempTable(ByVal sTableName As String) As Short Implements INGEPMCDB.DBDropTempTable
 		On Error GoTo ErrorHandler
 		Dim atTrans(2) As MITAREXTransTSType
 		Dim iRetVal As Short
@@ -619,7 +619,7 @@ ErrorHandler:
 
 	End Function
 
-	Public Function DBDropTempTableNoExec(ByVal sTableName As String) As String
+	Public Function DBDropTempTableNoExec(ByVal sTableName As String) As String Implements INGEPMCDB.DBDropTempTableNoExec
 
 		Dim sTable As String = String.Empty
 

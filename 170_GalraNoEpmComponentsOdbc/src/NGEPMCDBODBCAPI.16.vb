@@ -402,13 +402,13 @@ lbl_Exit:
 		
 	End Function
 	
-	Public Function EncryptPassword(ByVal sUncryptPassword As String, ByVal sKey As String) As String
+	Public Function EncryptPassword(ByVal sUncryptPassword As String, ByVal sKey As String) As String Implements INGEPMCDB.EncryptPassword
 		Dim oBlowfish As New GalraNo.Shared.Crypto.Blowfish
 		EncryptPassword = oBlowfish.EncryptString(sUncryptPassword, sKey)
 		oBlowfish = Nothing
 	End Function
 	
-	Public Function DecryptPassword(ByVal sEncryptPassword As String, ByVal sKey As String) As String
+	Public Function DecryptPassword(ByVal sEncryptPassword As String, ByVal sKey As String) As String Implements INGEPMCDB.DecryptPassword
 		Dim oBlowfish As New GalraNo.Shared.Crypto.Blowfish
 		DecryptPassword = oBlowfish.DecryptString(sEncryptPassword, sKey)
 		oBlowfish = Nothing

@@ -13,7 +13,7 @@ Partial Public Class NGEPMCDBODBCAPI
     ''' exactly one row. Zero rows or duplicate rows both fail. The enterprise cache is checked only
     ''' when the practice check passes.
     ''' </summary>
-    Public Function CheckValidCache() As Boolean
+    Public Function CheckValidCache() As Boolean Implements INGEPMCDB.CheckValidCache
         Dim tTransTSType As New MITAREXTransTSType
         Dim tTrans As New MITAREXTransType
         Dim iCols As Short

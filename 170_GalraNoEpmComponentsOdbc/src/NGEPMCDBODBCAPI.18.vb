@@ -15,7 +15,7 @@ Partial Public Class NGEPMCDBODBCAPI
 	' sDateFormat is the format to which the date column will be converted.
 	'
 	' EXAMPLE: (select GetDBConvert("tablea.col_name", "varchar", "YYYYMMDD"))
-		Public Function GetDBConvert(ByVal sColName As String, ByVal sToDataType As String, Optional ByVal sDateFormat As String = "") As String
+		Public Function GetDBConvert(ByVal sColName As String, ByVal sToDataType As String, Optional ByVal sDateFormat As String = "") As String Implements INGEPMCDB.GetDBConvert
         ' On Oracle this stays empty when no branch matches, for example 'timestamp' with no
         ' format, or 'bit'.
         Dim sReturn As String = String.Empty
@@ -102,7 +102,7 @@ Partial Public Class NGEPMCDBODBCAPI
 
 	' Get date difference between two dates in the specified part (Year, qtr, month...)
 	'
-		Public Function GetDBDateDiff(ByVal sDatePart As String, ByVal sStartDate As String, ByVal sEndDate As String, Optional ByVal sFormat As String = "") As Object
+		Public Function GetDBDateDiff(ByVal sDatePart As String, ByVal sStartDate As String, ByVal sEndDate As String, Optional ByVal sFormat As String = "") As Object Implements INGEPMCDB.GetDBDateDiff
         On Error GoTo ErrorHandler
 		
 		' Set first so that an error in the handler path returns an empty string.
@@ -144,7 +144,7 @@ ErrorHandler:
 	' select 1 from tablea where myfilename like "api[_]coder%" for SQL
 	' or
 	' select 1 from tablea where myfilename like "api!_coder%" for Oracle
-		Public Function GetDBLikeStmtUnderscoreEscapeChar(ByVal sText As String) As String
+		Public Function GetDBLikeStmtUnderscoreEscapeChar(ByVal sText As String) As String Implements INGEPMCDB.GetDBLikeStmtUnderscoreEscapeChar
         On Error GoTo ErrorHandler
 		' The Oracle form only works if the caller appends escape '!' to the LIKE clause. Only
 		' underscores are escaped; % is left as a wildcard.
@@ -172,7 +172,7 @@ ErrorHandler:
 	' RETURNS
 	' Oracle -- sFunctionName
 	' SQL -- dbo.sFunctionName
-    Public Function GetDBFunctionCall(sFunctionName As String) As String
+    Public Function GetDBFunctionCall(sFunctionName As String) As String Implements INGEPMCDB.GetDBFunctionCall
 
         ' SQL Server needs the schema prefix to call a scalar function. Oracle takes the bare
         ' name.
@@ -193,7 +193,7 @@ ErrorHandler:
 	' Returns the string value to append to the select statement
 	' USAGE:
 	' Use this instead of SetRowsLimit.
-		Public Function GetDBTopLimit(ByVal ePref As GalraNo.Epm.Components.App.PreferenceKeyID) As String
+		Public Function GetDBTopLimit(ByVal ePref As GalraNo.Epm.Components.App.PreferenceKeyID) As String Implements INGEPMCDB.GetDBTopLimit
 		Dim [sTop] As String
 		Dim iUserMinSel As Short
 		[sTop] = String.Empty
@@ -218,7 +218,7 @@ ErrorHandler:
 
 	' Get the specified part (Year, qtr, month...) of a date
 	'
-		Public Function GetDBDatePart(ByVal sDatePart As String, ByVal sDate As String, ByVal sFormat As String) As Object
+		Public Function GetDBDatePart(ByVal sDatePart As String, ByVal sDate As String, ByVal sFormat As String) As Object Implements INGEPMCDB.GetDBDatePart
         On Error GoTo ErrorHandler
 		GetDBDatePart = String.Empty
 		If DBMS = DBMSList.ngOracle Then
@@ -253,7 +253,7 @@ ErrorHandler:
 	' RETURNS new incremented date in ODBC depenedet manner
 	' USAGE
 	' Call this when you need to add or subtract to the current GetServerDate.
-		Public Function GetDBDateAdd(ByVal sDatePart As String, ByVal iNum As Short, ByVal sDate As String, Optional ByVal sFormat As String = "") As Object
+		Public Function GetDBDateAdd(ByVal sDatePart As String, ByVal iNum As Short, ByVal sDate As String, Optional ByVal sFormat As String = "") As Object Implements INGEPMCDB.GetDBDateAdd
         On Error GoTo ErrorHandler
 		
 		GetDBDateAdd = String.Empty
@@ -286,7 +286,7 @@ ErrorHandler:
 	' stored in FP relative to the SQL database that is being used for this call
 	'
 	' RETURNS new incremented date in ODBC dependent manner
-		Public Function GetDBDateAddCol(ByVal sDatePart As String, ByVal sColName As String, ByVal sDate As String, Optional ByVal sFormat As String = "") As Object
+		Public Function GetDBDateAddCol(ByVal sDatePart As String, ByVal sColName As String, ByVal sDate As String, Optional ByVal sFormat As String = "") As Object Implements INGEPMCDB.GetDBDateAddCol
         On Error GoTo ErrorHandler
 		
 		GetDBDateAddCol = String.Empty
@@ -309,7 +309,7 @@ ErrorHandler:
 	' This function calculates and returns the number of users logged on remotely.
 	' USAGE
 	' Call GetLoggedOnEPMUsersCount to look how many users might be logged on EPM
-    Public Function GetLoggedOnEPMUsersCount() As Integer
+    Public Function GetLoggedOnEPMUsersCount() As Integer Implements INGEPMCDB.GetLoggedOnEPMUsersCount
         Const MIN_LOGGED_ON_USERS As Integer = 0
         On Error GoTo ErrorHandler
 
@@ -365,7 +365,7 @@ ErrorHandler:
 
 	' Returns statement to search for either null or:
 	' ""
-		Public Function GetDBIsBlankOrNull(ByVal sColumnName As String) As String
+		Public Function GetDBIsBlankOrNull(ByVal sColumnName As String) As String Implements INGEPMCDB.GetDBIsBlankOrNull
 		Dim sReturn As String
 		
 		' Oracle stores '' as NULL, so IS NULL covers both cases. SQL Server needs ISNULL to catch
@@ -380,7 +380,7 @@ ErrorHandler:
 
 	' Returns statement to search for anything but null or:
 	' ""
-		Public Function GetDBIsNotBlankOrNull(ByVal sColumnName As String) As String
+		Public Function GetDBIsNotBlankOrNull(ByVal sColumnName As String) As String Implements INGEPMCDB.GetDBIsNotBlankOrNull
 		Dim sReturn As String
 		
 		' Mirror of GetDBIsBlankOrNull. All-space values count as blank on SQL Server.
@@ -395,7 +395,7 @@ ErrorHandler:
 	' This function retrieves system info data
 	' USAGE
 	' Call GetSysInfoValue to look system info data
-		Public Function GetSysInfoValue(ByVal sColumn As String) As String
+		Public Function GetSysInfoValue(ByVal sColumn As String) As String Implements INGEPMCDB.GetSysInfoValue
         Dim iLoadFlags As Integer
         Dim lRecsAffected As Long
         On Error GoTo ErrorHandler
@@ -435,7 +435,7 @@ ErrorHandler:
 		''' The key is the image id followed by the first tab field of the lookup result. Nothing is
 		''' returned when no key can be built.
 		''' </summary>
-		Public Function GetCacheKey(ByVal sImageTable As String, ByVal sKeyColName As String, ByVal sImageId As String) As String
+		Public Function GetCacheKey(ByVal sImageTable As String, ByVal sKeyColName As String, ByVal sImageId As String) As String Implements INGEPMCDB.GetCacheKey
         Dim sRecord As String
         Dim sField As String
         Dim sReturn As String
@@ -499,7 +499,7 @@ ErrorHandler:
 	' "select rowid from tablea where tablea.fielda = 'xyz'"
 	' other dbms: sField = 'sValue' if sValue != CStr("")
 	' sField is null, '' if sValue = CStr("")
-		Public Function GetDBFieldIsStringOrNull(ByVal sField As String, ByVal sValue As String) As String
+		Public Function GetDBFieldIsStringOrNull(ByVal sField As String, ByVal sValue As String) As String Implements INGEPMCDB.GetDBFieldIsStringOrNull
         If DBMS = DBMSList.ngOracle Then
             ' In VB, "" equals vbNullString, so both empty and Nothing values test for NULL.
             If sValue = vbNullString Then

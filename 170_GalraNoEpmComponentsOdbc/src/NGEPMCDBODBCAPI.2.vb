@@ -251,7 +251,7 @@ Partial Public Class NGEPMCDBODBCAPI
         End Get
     End Property
 
-    Public Property ReportServer() As Boolean
+    Public Property ReportServer() As Boolean Implements INGEPMCDB.ReportServer
         Get
             Return mbReportServer
         End Get
@@ -260,7 +260,7 @@ Partial Public Class NGEPMCDBODBCAPI
         End Set
     End Property
 
-    Public Property ReportServerSite() As Boolean
+    Public Property ReportServerSite() As Boolean Implements INGEPMCDB.ReportServerSite
         Get
             Return mbReportServerSite
         End Get
@@ -269,7 +269,7 @@ Partial Public Class NGEPMCDBODBCAPI
         End Set
     End Property
 
-    Public Property SourceApp() As SourceApplication
+    Public Property SourceApp() As SourceApplication Implements INGEPMCDB.SourceApp
         Get
             Return GeSourceApp
         End Get
@@ -278,7 +278,7 @@ Partial Public Class NGEPMCDBODBCAPI
         End Set
     End Property
 
-    Public Property Async() As Boolean
+    Public Property Async() As Boolean Implements INGEPMCDB.Async
         Get
             Return mbAsync
         End Get
@@ -287,19 +287,19 @@ Partial Public Class NGEPMCDBODBCAPI
         End Set
     End Property
 
-    Public WriteOnly Property AppBuild() As String
+    Public WriteOnly Property AppBuild() As String Implements INGEPMCDB.AppBuild
         Set(ByVal Value As String)
             msAppBuild = Value
         End Set
     End Property
 
-    Public WriteOnly Property AppName() As String
+    Public WriteOnly Property AppName() As String Implements INGEPMCDB.AppName
         Set(ByVal Value As String)
             msAppName = Value
         End Set
     End Property
 
-    Public Property Henv() As Integer
+    Public Property Henv() As Integer Implements INGEPMCDB.Henv
         Get
             ' Valid only once macConstants has an entry for meConnectionID.
             Return macConstants(meConnectionID).Henv
@@ -309,7 +309,7 @@ Partial Public Class NGEPMCDBODBCAPI
         End Set
     End Property
 
-    Public Property Hdbc() As Integer
+    Public Property Hdbc() As Integer Implements INGEPMCDB.Hdbc
         Get
             Return macConstants(meConnectionID).Hdbc
         End Get
@@ -354,7 +354,7 @@ Partial Public Class NGEPMCDBODBCAPI
         'SEND - 1.116
         On Error Resume Next
         If gbLogoutBypassFlag = False Then
-            glLogoutTimer = Timer
+            glLogoutTimer = DateAndTime.Timer
         End If
         Select Case meDBMS
             Case DBMSList.ngOracle 'UPG-1287 oracle-odbc
@@ -502,7 +502,7 @@ DBCheckSQLNextPass:
     ''' </summary>
     Public Function GetConnectionData(ByRef sDSN As String, _
                                       ByRef sUserID As String, _
-                                      ByRef sPassword As String) As Short
+                                      ByRef sPassword As String) As Short Implements INGEPMCDB.GetConnectionData
         Dim sBuff As String = String.Empty
         Dim sIniStr As New FixedLengthString(255)
         On Error GoTo GetConnectionData_Error
@@ -689,7 +689,7 @@ DBConnect_Quit:
 
 #Region "No DTC String Usage"
 
-    Public Function DBDescribeError(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sError As String, ByRef lNative As Integer) As Short
+    Public Function DBDescribeError(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sError As String, ByRef lNative As Integer) As Short Implements INGEPMCDB.DBDescribeError
         '/*IF/ELSE strings must be constant and updated in reverse order - UPG-1791*/
         Dim bFirst, bSilent As Boolean
         Dim iRetCode As Short

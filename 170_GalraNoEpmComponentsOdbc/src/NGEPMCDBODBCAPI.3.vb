@@ -51,7 +51,7 @@ Private Sub OutputToFile(ByVal lNative As Integer, ByVal sNativeDesc As String, 
 
 End Sub
 
-Public Function DBDisconnect() As Short
+Public Function DBDisconnect() As Short Implements INGEPMCDB.DBDisconnect
 
 	Dim iRC As Short
 
@@ -76,7 +76,7 @@ Public Function DBDisconnect() As Short
 
 End Function
 
-Public Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String) As Short
+Public Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String) As Short Implements INGEPMCDB.DBEndTrans
 
 	Dim iRC As Short
 
@@ -96,7 +96,7 @@ Public Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal 
 
 End Function
 
-Public Function DBExecDirect(ByVal lHstmt As Integer, ByVal sSQL As String, ByVal sError As String) As Short
+Public Function DBExecDirect(ByVal lHstmt As Integer, ByVal sSQL As String, ByVal sError As String) As Short Implements INGEPMCDB.DBExecDirect
 
 	Dim iRC As Short
 
@@ -124,7 +124,7 @@ Public Function DBExecDirect(ByVal lHstmt As Integer, ByVal sSQL As String, ByVa
 	DBExecDirect = iRC
 End Function
 
-Public Function DBRowCount(ByVal lHstmt As Integer) As Short
+Public Function DBRowCount(ByVal lHstmt As Integer) As Short Implements INGEPMCDB.DBRowCount
 
 	Dim iRC As Short
 	Dim lNumRows As Integer
@@ -150,7 +150,7 @@ End Function
 ''' Entries run from index 1 to UBound, and index 0 is never read. -1 means success. The whole set
 ''' runs in one transaction and is resubmitted up to three times on deadlock 1205.
 ''' </summary>
-Public Function DBExecManyTS(ByRef acTransTS() As MITAREXTransTSType, Optional ByVal bShowStatus As Boolean = False, Optional ByVal bThrowEx As Boolean = False) As Short
+Public Function DBExecManyTS(ByRef acTransTS() As MITAREXTransTSType, Optional ByVal bShowStatus As Boolean = False, Optional ByVal bThrowEx As Boolean = False) As Short Implements INGEPMCDB.DBExecManyTS
 
 	Dim bNothingExecuted As Boolean
 	Dim bDeadlock As Boolean

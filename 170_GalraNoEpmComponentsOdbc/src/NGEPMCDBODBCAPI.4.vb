@@ -36,7 +36,7 @@ Partial Public Class NGEPMCDBODBCAPI
     ''' False, then repeat with True while the result is 2 (SQL_STILL_EXECUTING). Hstmt must not
     ''' be replaced in between.
     ''' </summary>
-    Public Function DBExecAsync(sSQL As String, lRows As Integer, bInProgress As Boolean) As Short
+    Public Function DBExecAsync(sSQL As String, lRows As Integer, bInProgress As Boolean) As Short Implements INGEPMCDB.DBExecAsync
         System.Threading.Monitor.Enter(mobjLock)
         Try
             Dim iStatus As Short
@@ -105,7 +105,7 @@ Partial Public Class NGEPMCDBODBCAPI
     ''' Async mode (statement attribute 4, SQL_ATTR_ASYNC_ENABLE) is switched on only on the
     ''' first call; polls reuse it. Returns 2 while the statement is still running.
     ''' </summary>
-    Public Function DBExecDirectAsync(bInProgress As Boolean, lHstmt As Integer, sSQL As String, ByRef sError As String) As Short
+    Public Function DBExecDirectAsync(bInProgress As Boolean, lHstmt As Integer, sSQL As String, ByRef sError As String) As Short Implements INGEPMCDB.DBExecDirectAsync
         System.Threading.Monitor.Enter(mobjLock)
         Dim iStatus As Short
         Try

@@ -114,7 +114,7 @@ Partial Public Class NGEPMCDBODBCAPI
             Case "TSONLY"
                 cTrans.DBSys = 1
                 Select Case meDBMS
-                    Case DBMSList.mmSQLServer
+                    Case DBMSList.ngSqlServer
                         cTrans.Columns = "MAX(" + sTable + ".modify_timestamp)"
                     Case Else
                         cTrans.Columns = "MAX(" + sTable + ".row_timestamp)"
@@ -123,7 +123,7 @@ Partial Public Class NGEPMCDBODBCAPI
             Case "SINGLE"
                 cTrans.DBSys = 1
                 Select Case meDBMS
-                    Case DBMSList.mmSQLServer
+                    Case DBMSList.ngSqlServer
                         cTrans.Columns = "" + sTable + ".modify_timestamp," + sTable + ".modified_by"
                     Case Else
                         cTrans.Columns = ("" & sTable) + ".row_timestamp," & sTable & ".modified_by"
@@ -131,7 +131,7 @@ Partial Public Class NGEPMCDBODBCAPI
             Case "EXECMANY"
                 cTrans.DBSys = 1
                 Select Case meDBMS
-                    Case DBMSList.mmSQLServer
+                    Case DBMSList.ngSqlServer
                         cTrans.Columns = "MAX(" + sTable + ".modify_timestamp),COUNT(*)"
                     Case Else
                         cTrans.Columns = "MAX(" + sTable + ".row_timestamp),COUNT(*)"
@@ -141,7 +141,7 @@ Partial Public Class NGEPMCDBODBCAPI
                 ' USER mode sets only a timestamp format on column 1 and leaves DBSys unset.
                 cTrans.FormatCol(1) = TransTypeFormat.mmFormatTimeStamp
                 Select Case meDBMS
-                    Case DBMSList.mmSQLServer
+                    Case DBMSList.ngSqlServer
                         cTrans.Columns = "" + sTable + ".modify_timestamp," + sTable + ".modified_by"
                     Case Else
                         cTrans.Columns = ("" & sTable) + ".row_timestamp," & sTable & ".modified_by"
@@ -493,7 +493,7 @@ DBInitDSNExit:
     End Function
 
 
-    Public Sub ReadSystemPreferences()
+    Public Sub ReadSystemPreferences() Implements INGEPMCDB.ReadSystemPreferences
 
         Dim cTrans As New MITAREXTransType
         Dim Values As String(,) = Nothing

@@ -17,7 +17,7 @@ Partial Public Class NGEPMCDBODBCAPI
     ''' sCodeListFile: CT code tables, ML master lists, or MF/PM database tables. Returns -1 for
     ''' CT and ML. For the MF/PM paths it returns what the load call returned.
     ''' </summary>
-    Function DBLoadCodeListFile(ByVal cCtrl As Object, ByVal sCodeListFile As String, ByVal iFormat As Integer, Optional ByVal bShowHiddenItems As Boolean = False) As Short
+    Function DBLoadCodeListFile(ByVal cCtrl As Object, ByVal sCodeListFile As String, ByVal iFormat As Integer, Optional ByVal bShowHiddenItems As Boolean = False) As Short Implements INGEPMCDB.DBLoadCodeListFile
         Dim trans As New MITAREXTransType
         Dim result, i, j As Short
         Dim mstrComboListAppend As String

@@ -10,7 +10,7 @@ Imports GalraNo.Epm.Components.App
 Partial Public Class NGEPMCDBODBCAPI
     Implements INGEPMCDB
 
-    Public Function DBLoadCodeListFileArray(ByRef asCodeDesc(,) As String, ByVal sCodeListFile As String, ByVal iFormat As Short, Optional ByVal bShowHiddenItems As Boolean = True, Optional bBypassRefresh As Boolean = False) As Short
+    Public Function DBLoadCodeListFileArray(ByRef asCodeDesc(,) As String, ByVal sCodeListFile As String, ByVal iFormat As Short, Optional ByVal bShowHiddenItems As Boolean = True, Optional bBypassRefresh As Boolean = False) As Short Implements INGEPMCDB.DBLoadCodeListFileArray
         Dim uTrans As New MITAREXTransType
         Dim iRC As Short
         Dim iResult As Short

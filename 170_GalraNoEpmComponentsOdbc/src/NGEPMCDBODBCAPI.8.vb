@@ -52,7 +52,7 @@ Partial Public Class NGEPMCDBODBCAPI
 			Exit Function
 		End If
 		' Force the ODBC path before the query is built and loaded.
-		cTrans.DBSys = DBSys.ODBC
+		cTrans.DBSys = DBSystem.DB_ODBC
 
 		rstat = DBLoadArray(cTrans, vKeyArray, iNumCols, lNumRows)
 

@@ -81,7 +81,7 @@ Partial Public Class NGEPMCDBODBCAPI
             End If
         End If
 
-        cTrans.DBSys = DBSys.DBODBC
+        cTrans.DBSys = DBSystem.DB_ODBC
         nStatus = DBLoadArray(cTrans, aVals, nOutRecs, lTryCount, Nothing)
 
         ' With GenSQL set, this returns before the status check and no controls are filled.

@@ -56,8 +56,6 @@ Partial Public Class NGEPMCDBODBCAPI
 	''' </summary>
 	Private masAssignedKeys(mmAssignedKeys) As String
 	Private miLastKeyPosition As Short
-	Const ngUserKey As String = "YOUR_USER_KEY"
-	Const ngPassKey As String = "YOUR_PASS_KEY"
     Private mcolDBColumns As New GalraNo.Epm.Collections.ValueKeyCollection
 	Dim matTableMaxLengths() As TableMaxLengthsType
 	Const MAX_TABLES As Short = 35
@@ -135,7 +133,7 @@ Partial Public Class NGEPMCDBODBCAPI
     ''' 
     ''' Returns:            Database Client
     ''' </summary>
-    Public Function GetDatabaseClient() As DatabaseClient
+    Public Function GetDatabaseClient() As DatabaseClient Implements INGEPMCDB.GetDatabaseClient
         Dim oClient As DatabaseClient = Nothing
 		Return oClient
 	End Function
@@ -144,7 +142,7 @@ Partial Public Class NGEPMCDBODBCAPI
 	'********************************************************************************
 	'*
 	'********************************************************************************
-	Public Function CreateTempTableConversion(ByRef sTableName As String, ByVal sTableNamePrefix As String) As String
+	Public Function CreateTempTableConversion(ByRef sTableName As String, ByVal sTableNamePrefix As String) As String Implements INGEPMCDB.CreateTempTableConversion
 		' sTableName is ByRef, so the caller gets back the prefixed name that the CREATE statement
 		' uses.
 		sTableName = GetTempTableName(sTableName, sTableNamePrefix)
@@ -159,7 +157,7 @@ Partial Public Class NGEPMCDBODBCAPI
 	'********************************************************************************
 	'*
 	'********************************************************************************
-	Public Function GetTempTableName(ByVal sTableName As String, ByVal sTableNamePrefix As String) As String
+	Public Function GetTempTableName(ByVal sTableName As String, ByVal sTableNamePrefix As String) As String Implements INGEPMCDB.GetTempTableName
 
 		' With no name given, one is made from DBGetKey2 and the prefix.
 		If String.IsNullOrEmpty(sTableName) Then
@@ -189,7 +187,7 @@ Partial Public Class NGEPMCDBODBCAPI
     ''' compliant string in form "UPDATE table SET (col1, col2) = SELECT val1, val2 FROM ..."
     ''' but will return sUpdateStatement if no sets are found. Use ")" if the statement is pad by 
     ''' the object .</summary>
-    Public Function OracleUpdateStatementConversion(ByVal sUpdateStatement As String, ByVal sDelimit As String) As String
+    Public Function OracleUpdateStatementConversion(ByVal sUpdateStatement As String, ByVal sDelimit As String) As String Implements INGEPMCDB.OracleUpdateStatementConversion
 
         Dim iPtr As Short
         Dim iPosEq As Short
@@ -269,7 +267,7 @@ Partial Public Class NGEPMCDBODBCAPI
     '*************************************************************************************
     '*
     '*************************************************************************************
-    Public Function CreateTempTableOnCommitPreserveRows() As String
+    Public Function CreateTempTableOnCommitPreserveRows() As String Implements INGEPMCDB.CreateTempTableOnCommitPreserveRows
 
         ' Rows in an Oracle global temporary table are deleted at commit by default. This clause
         ' keeps them for the session, so it belongs at the end of the statement from
@@ -284,7 +282,7 @@ Partial Public Class NGEPMCDBODBCAPI
 	'********************************************************************************
 	'*
 	'********************************************************************************
-    Public Function CreateIndexConversion(ByVal bUnique As Boolean, ByVal bClustered As Boolean) As String
+    Public Function CreateIndexConversion(ByVal bUnique As Boolean, ByVal bClustered As Boolean) As String Implements INGEPMCDB.CreateIndexConversion
 
         Dim sCreateIndex As String = String.Empty
         sCreateIndex = "CREATE "
@@ -309,7 +307,7 @@ Partial Public Class NGEPMCDBODBCAPI
         Return sCreateIndex
     End Function
 
-    Public Function Attempt(ByVal iResultCode As Short, ByVal sError As String, ByVal iCritical As Short) As Short
+    Public Function Attempt(ByVal iResultCode As Short, ByVal sError As String, ByVal iCritical As Short) As Short Implements INGEPMCDB.Attempt
         Dim lRetCode As Short
         Dim iErrCtr As Integer
         Dim sSaveSQL As String = String.Empty
@@ -350,7 +348,7 @@ Partial Public Class NGEPMCDBODBCAPI
     End Function
 
 
-    Public Function GetGUIDFunctionName() As String
+    Public Function GetGUIDFunctionName() As String Implements INGEPMCDB.GetGUIDFunctionName
         Dim sGUIDName As String = String.Empty
         ' Any DBMS other than SQL Server or Oracle gets an empty name.
         Select Case meDBMS
@@ -369,18 +367,18 @@ Partial Public Class NGEPMCDBODBCAPI
     '********************************************************************************
     '*
     ' Used in conjunction with Master GetList
-    Public Function CreateGUID() As String
+    Public Function CreateGUID() As String Implements INGEPMCDB.CreateGUID
         ' This gives the 36-character hyphenated form in upper case, for example
         ' "0F8FAD5B-D9CB-469F-A165-70867728950E".
         Return System.Guid.NewGuid().ToString().Trim().ToUpper()
 
     End Function
 
-	Public Sub DBAddComboDeselect(ByVal cCtrl As Object)
+	Public Sub DBAddComboDeselect(ByVal cCtrl As Object) Implements INGEPMCDB.DBAddComboDeselect
 		cCtrl.Items.Add(ngComboDeselectItem)
     End Sub
 
-    Public Function DBCheckComboDeselect(ByVal cCtrl As Object) As Boolean
+    Public Function DBCheckComboDeselect(ByVal cCtrl As Object) As Boolean Implements INGEPMCDB.DBCheckComboDeselect
 
         Dim sCtrl As String
         Dim bReturnCode As Boolean
@@ -421,7 +419,7 @@ Partial Public Class NGEPMCDBODBCAPI
     '*
     '* This function will change the text of the first line to "<All>" if any of the
     '* the other lines are selected.
-    Public Sub DBCheckComboSelectAllOptions(ByVal cCtrl As Object)
+    Public Sub DBCheckComboSelectAllOptions(ByVal cCtrl As Object) Implements INGEPMCDB.DBCheckComboSelectAllOptions
 
         Dim i As Short
         Dim iNbrSelected As Short
@@ -492,11 +490,11 @@ ErrorHandler:
 
     End Sub
 
-    Public Function DBCheckSingleQuotes(ByVal sString As String) As String
+    Public Function DBCheckSingleQuotes(ByVal sString As String) As String Implements INGEPMCDB.DBCheckSingleQuotes
         DBCheckSingleQuotes = modODBC.CheckSingleQuotes(sString)
     End Function
 
-	Public Property LogoutTimer() As Integer
+	Public Property LogoutTimer() As Integer Implements INGEPMCDB.LogoutTimer
 		Get
 			LogoutTimer = glLogoutTimer
 		End Get
@@ -505,13 +503,13 @@ ErrorHandler:
 		End Set
 	End Property
 
-	Public WriteOnly Property MessageBoxTitle() As String
+	Public WriteOnly Property MessageBoxTitle() As String Implements INGEPMCDB.MessageBoxTitle
 		Set(value As String)
             mcMisc.MessageBoxTitle = value
 		End Set
 	End Property
 
-	Public Property LogSQLtoFile() As Boolean
+	Public Property LogSQLtoFile() As Boolean Implements INGEPMCDB.LogSQLtoFile
 		Get
 			Return gbLogSQLtoFile
 		End Get
@@ -521,13 +519,13 @@ ErrorHandler:
 		End Set
 	End Property
 
-	Public ReadOnly Property LastExecManyErrorIndex() As Short
+	Public ReadOnly Property LastExecManyErrorIndex() As Short Implements INGEPMCDB.LastExecManyErrorIndex
 		Get
 			Return miLastExecManyErrorIndex
 		End Get
 	End Property
 
-	Public ReadOnly Property DBName() As String
+	Public ReadOnly Property DBName() As String Implements INGEPMCDB.DBName
 		Get
 			Return msDBName
 		End Get

@@ -3,6 +3,49 @@ Option Explicit On
 Public Enum DBMSList
   ngSqlServer = 0
   ngOracle = 1
+  ngAccess = 2
+  ngSybase = 3
+  ngTimesTen = 4
+  ngSQLNative = 5
+  DBMS_RBS = 6
+  DB2 = 7
+End Enum
+''' <summary>
+''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.
+''' </summary>
+Public Enum DBSystem
+  DB_ODBC = 0
+End Enum
+''' <summary>
+''' Column types a FormatCol entry can carry (compared Mod 1000). Numbered from 500, above the
+''' TransTypeFormat display formats, so the two never match each other.
+''' </summary>
+Public Enum TransTypeColumns
+  mmColBigInt = 500
+  mmColLongInt = 501
+  mmColDateTime = 502
+  mmColDecimal = 503
+  mmColNumeric = 504
+  mmColDouble = 505
+  mmColInteger = 506
+  mmColLongText = 507
+  mmColReal = 508
+  mmColTinyInt = 509
+  mmColBit = 510
+  mmColChar = 511
+  mmColMemo = 512
+  mmColMoney = 513
+  mmColSmallInt = 514
+  mmColText = 515
+  mmColTime = 516
+  mmColTimeStamp = 517
+  mmColVarChar = 518
+  mmColVarChar2000 = 519
+  mmColVarChar2500 = 520
+  mmColVarChar3000 = 521
+  mmColVarChar3500 = 522
+  mmColVarChar4000 = 523
+  mmColVarCharRaw = 524
 End Enum
 ''' <summary>
 ''' Later members count up from 1, so GetUpdatesSQL is 2 and Print is 5.

@@ -24,7 +24,7 @@ namespace GalraNo.PatientPortal.Common
                 mailMessage.Body = emailNotification.MailContent;
 
                 // The client uses the default port for the given host.
-                SmtpClient smtpClient = new SmtpClient(emailNotification.Host);
+                System.Net.Mail.SmtpClient smtpClient = new System.Net.Mail.SmtpClient(emailNotification.Host);
 
                 mailMessage.IsBodyHtml = emailNotification.IsHtmlFormat;
 

@@ -199,6 +199,14 @@ Partial Public Class MITAREXApp
 	End Sub
 
 	''' <summary>
+	''' Replaces a cache's display values, indexed like GetProcessedData (by preference number). The
+	''' database layer fills them when it loads a single-row cache.
+	''' </summary>
+	Public Sub UpdateProcessedArray(ByRef eCacheName As CacheNameEnum, ByRef avProcessed() As Object)
+		matCache(eCacheName).avProcessed = avProcessed
+	End Sub
+
+	''' <summary>
 	''' Index 1 holds the raw column, 0 is an empty array and 2 and above are processed data, as
 	''' described on avProcessed.
 	''' </summary>
@@ -308,6 +316,22 @@ Public Enum PrefCacheID
 	mmCacheIDPracTaxPrefs
 	mmCacheIDPreferredLocations
 	mmCacheIDPreferredSchedulingLocations
+	' Caches that InitWhere and ResetCache name; each has a slot of its own after the ones above.
+	mmCacheIDPracOldPrefs
+	mmCacheIDPracNonRevFilters
+	mmCacheIDPracRevFilters
+	mmCacheIDPracDoctorPrefs
+	mmCacheIDPracLocPrefs
+	mmCacheIDPracMAPrefs
+	mmCacheIDPracCompNonDoctorFilters
+	mmCacheIDPracCompNonRevFilters
+	mmCacheIDPracTranCodeFilter
+	mmCacheIDPracESTooltipPrefs
+	mmCacheIDPracCustomPrefs
+	mmCacheIDPracCustomFilters
+	mmCacheIDUserCompNonRevFilters
+	mmCacheIDUserESTooltipPrefs
+	mmCacheIDAttendingProviders1
 End Enum
 
 Public Enum CacheMode
@@ -324,6 +348,53 @@ Public Enum CacheMode
 	mmCacheModeSchedulingLocations
 	mmCacheModePreferredLocations
 	mmCacheModePreferredSchedulingLocations
+	' Modes the database layer names that LoadTranCodeMstr and the other loaders do not list.
+	ngFromCodeType
+	ngTranTSFromCodeType
+	ngTranTSNesByCodeType
+	ngTrans
+	ngTransByCodeType
+	ngTransBySelein
+	ngTransByStypeAndCodeType
+	AllActiveTeamCodes
+	AllContracts
+	AllTeamCodes
+	CachedAttendingPhysicians
+	CachedReferringPhysicians
+	CommonTeamCodes
+	CommonTransmitTeamCodes
+	EntityAll
+	EntityEntity
+	EntityMaster
+	EntityTransaction
+	EpmiAmndPriority
+	EpmiBillingOrderPriority
+	EpmiLabOrderPriority
+	EpmiOrderPriority
+	EpmiRenderingProviders
+	HL7ImagesPriority
+	LocationBySegment1
+	LocationBySegment2
+	MasterEntity
+	MasterEntityByQuery
+	PMLocation_Account
+	PMLocation_All
+	PMLocation_OrderLocations
+	PMLocation_Visit
+	PatientTeamCodes
+	PatientTransmitTeamCodesbyPriority
+	Practice
+	Tenant
+	' Other names the database layer uses for the modes above.
+	ngLoadLocations = mmCacheModeLocations0
+	ngLoadSchedulingLocations = mmCacheModeSchedulingLocations
+	ngLoadPreferredLocations = mmCacheModePreferredLocations
+	ngLoadPreferredSchedulingLocations = mmCacheModePreferredSchedulingLocations
+	ngRenderingProviders = mmCacheModeAttendingProviders0
+	ngOrderingProviders = mmCacheModeAttendingProviders1
+	Locations = mmCacheModeLocations0
+	SchedulingLocations = mmCacheModeSchedulingLocations
+	RenderingProviders = mmCacheModeAttendingProviders0
 End Enum
 
 ''' <summary>
@@ -357,6 +428,53 @@ Public Enum CacheNameEnum
 	ngCacheNamePracASPrefs2
 	ngCacheNamePracTaxPrefs
 	ngCacheNamePreferredSchedulingLocations
+	' Caches the database layer names that have no entry in InitApp; each takes the next slot.
+	xS_FUNCTIONS
+	ngSmartClientCache
+	ngSmartViewCache
+	ngReportCache
+	ngCSISCache
+	ngOtherPracticeCache
+	ngReportObjectCache
+	ngSecondaryPracticeCache
+	ngSmartPartsPrefCache
+	ngIpro4CentralizedConfigCache
+	ngWebfolders2PrefCache
+	ngPracticePref54Cache
+	ngAnalyticsPrefCache
+	ngUserPref54Cache
+	ngUserAppPrefCache
+	ngPracCDSConfig
+	ngPracCoding
+	ngPracEncounterRules
+	ngPracGeneral
+	ngPracImgCapture
+	ngPracInterop
+	ngPracPOS
+	ngPracPopups
+	ngPracPrinting
+	ngPracTemplates
+	ngPracWorkflow
+	' Other names the database layer uses for the caches above.
+	ngPracticePrefCache = ngCacheNamePracticePrefs
+	ngPracPrefCache = ngCacheNamePracticePrefs
+	ngUserPrefCache = ngCacheNameUserPrefs
+	ngEnterprisePrefCache = ngCacheNameEnterprise
+	ngEntPrefCache = ngCacheNameEnterprise
+	ngAppointmentSchedulingPrefCache = ngCacheNameASPrefs
+	ngApptSchPrefCache = ngCacheNameASPrefs
+	ngASToolTipPrefCache = ngCacheNameASTooltipPrefs
+	ngApptSchTooltipCache = ngCacheNameASTooltipPrefs
+	ngTransTypeCache = ngCacheNameTranCodeMstr
+	ngTranCodeMstr = ngCacheNameTranCodeMstr
+	ngRenderingProviderCache = ngCacheNameRenderingProviders
+	ngProviderCache = ngCacheNameRenderingProviders
+	ngProviderCache2 = ngCacheNameRenderingProviders1
+	ngLocationCache = ngCacheNameLocations
+	ngAppointmentSchedulingStatusLocationCache = ngCacheNameSchedulingLocations
+	ngSchedLocation = ngCacheNameSchedulingLocations
+	ngEmployeeLocationCache = ngCacheNamePreferredLocations
+	ngEmployeeSchedulingStatusLocationCache = ngCacheNamePreferredSchedulingLocations
 End Enum
 
 ''' <summary>
@@ -542,4 +660,17 @@ Public Enum EnterprisePreferenceKeyID
 	mmEntUDVendorMatch10 = 4176
 	mmUseDefaultLib = 4177
 	mmRequireEffLoc = 4178
+	USE_SELF_PAY_PREF = 4179
+	CLAIM_PAID_INS_DEF = 4180
+End Enum
+
+''' <summary>
+''' Display formats of cached columns (CacheType.aiFormat). The numbers are the database layer's
+''' TransTypeFormat codes, as in FormatCopy.
+''' </summary>
+Public Enum FormatTypes
+	Phone = 5
+	ZipCode = 19
+	[Boolean] = 29
+	MultiLineChar = 53
 End Enum

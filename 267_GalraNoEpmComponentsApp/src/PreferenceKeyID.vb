@@ -1225,5 +1225,7 @@ Public Enum PreferenceKeyID As Integer
     mmSumTaxByLine = 8007
     mmRollUpTax = 8008
     mmTxtRollUpTax = 8009
+    ' Dictation medical record counter display (C or D shows the last nine characters).
+    DictateCounterPref = 1023
 
 End Enum

@@ -13,6 +13,17 @@ namespace GalraNo.Core.Extensions
             return string.Format(CultureInfo.CurrentCulture, format, args);
         }
 
+        public static bool IsNullOrEmpty(this string value)
+        {
+            return string.IsNullOrEmpty(value);
+        }
+
+        /// <summary>string.Format with the format as the target (as FormatStr).</summary>
+        public static string FormatString(this string format, params object[] args)
+        {
+            return string.Format(CultureInfo.CurrentCulture, format, args);
+        }
+
         public static byte[] ToUtf8Bytes(this string text)
         {
             return text == null ? null : Encoding.UTF8.GetBytes(text);

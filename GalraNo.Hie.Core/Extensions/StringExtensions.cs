@@ -1,3 +1,4 @@
+using System;
 using System.Globalization;
 
 namespace GalraNo.Hie.Core.Extensions
@@ -13,6 +14,28 @@ namespace GalraNo.Hie.Core.Extensions
         public static string FormatStr(this string format, params object[] args)
         {
             return string.Format(CultureInfo.InvariantCulture, format, args);
+        }
+
+        private static readonly string[] Hl7DtmFormats =
+        {
+            "yyyyMMddHHmmss.FFFFzzz", "yyyyMMddHHmmsszzz", "yyyyMMddHHmmzzz", "yyyyMMddHHzzz",
+            "yyyyMMddHHmmss.FFFF", "yyyyMMddHHmmss", "yyyyMMddHHmm", "yyyyMMddHH", "yyyyMMdd", "yyyyMM", "yyyy"
+        };
+
+        /// <summary>
+        /// An HL7 DTM value (YYYY[MM[DD[HH[MM[SS[.S...]]]]]][+/-ZZZZ]) as a DateTime, or null when it is not one.
+        /// </summary>
+        public static DateTime? ToHl7DtmDateTimeOrDefault(this string value)
+        {
+            if (string.IsNullOrEmpty(value)) return null;
+            string s = value.Trim();
+            // .NET reads an offset as +hh:mm; HL7 writes +hhmm.
+            int sign = Math.Max(s.LastIndexOf('+'), s.LastIndexOf('-'));
+            if (sign > 0 && s.Length - sign == 5) s = s.Substring(0, sign + 3) + ":" + s.Substring(sign + 3);
+            DateTime result;
+            if (DateTime.TryParseExact(s, Hl7DtmFormats, CultureInfo.InvariantCulture, DateTimeStyles.None, out result))
+                return result;
+            return null;
         }
     }
 }

@@ -3,6 +3,7 @@ using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using GalraNo.EvdeVo.Properties;
 using ESig;
+using static GalraNo.ESig;
 using System.Drawing;
 using GalraNo.Utilities;
 using System.IO;

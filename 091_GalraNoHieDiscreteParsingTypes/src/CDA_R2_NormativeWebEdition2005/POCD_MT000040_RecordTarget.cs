@@ -593,22 +593,22 @@ namespace GalraNo.Hie.Discrete.Parsing.Types.CDA_R2_NormativeWebEdition2005
 		/// nullFlavor is an attribute with no namespace, given as "". A null newValue is skipped
 		/// without notice, so no empty attribute gets written.
 		/// </summary>
-		internal void InsertnullFlavorAt(Types.NullFlavor newValue, int index)
+		internal void InsertnullFlavorAt(NullFlavor newValue, int index)
 		{
 			if (!newValue.IsNull())
 			{
 				InsertDomChildAt (NodeType.Attribute, "", "nullFlavor", index, newValue.ToString());
 			}
-		} // InsertnullFlavorAt(Types.NullFlavor newValue, int index)
+		} // InsertnullFlavorAt(NullFlavor newValue, int index)
 		
 		/// <summary>
 		/// Unlike Add and Insert, there is no IsNull check here. Whatever newValue.ToString()
 		/// returns is written.
 		/// </summary>
-		internal void ReplacenullFlavorAt(Types.NullFlavor newValue, int index)
+		internal void ReplacenullFlavorAt(NullFlavor newValue, int index)
 		{
 			ReplaceDomChildAt (NodeType.Attribute, "", "nullFlavor", index, newValue.ToString());
-		} // ReplacenullFlavorAt(Types.NullFlavor newValue, int index)
+		} // ReplacenullFlavorAt(NullFlavor newValue, int index)
 		
 		internal static int GetnullFlavorMinCount()
 		{
@@ -665,17 +665,17 @@ namespace GalraNo.Hie.Discrete.Parsing.Types.CDA_R2_NormativeWebEdition2005
 		/// Returns an unset NullFlavor value. It touches no DOM node, and passing it unchanged to
 		/// AddnullFlavor writes nothing.
 		/// </summary>
-		internal Types.NullFlavor NewnullFlavor()
+		internal NullFlavor NewnullFlavor()
 		{
-			return new Types.NullFlavor ();
+			return new NullFlavor ();
 		} // NewnullFlavor()
 		
 		/// <summary>
 		/// Reads the attribute's text and wraps it in a NullFlavor value.
 		/// </summary>
-		internal Types.NullFlavor GetnullFlavorAt(int index)
+		internal NullFlavor GetnullFlavorAt(int index)
 		{
-			return new Types.NullFlavor (GetDomNodeValue(GetDomChildAt(NodeType.Attribute, "", "nullFlavor", index)));
+			return new NullFlavor (GetDomNodeValue(GetDomChildAt(NodeType.Attribute, "", "nullFlavor", index)));
 		} // GetnullFlavorAt(int index)
 		
 		internal XmlNode GetStartingnullFlavorCursor()
@@ -691,19 +691,19 @@ namespace GalraNo.Hie.Discrete.Parsing.Types.CDA_R2_NormativeWebEdition2005
 		/// <summary>
 		/// Throws XmlException on a null cursor. Otherwise it reads the attribute's Value directly.
 		/// </summary>
-		internal Types.NullFlavor GetnullFlavorValueAtCursor(XmlNode curNode)
+		internal NullFlavor GetnullFlavorValueAtCursor(XmlNode curNode)
 		{
 			if (curNode == null)
 				throw new XmlException ("Out of range");
-			return new Types.NullFlavor (curNode.Value);
+			return new NullFlavor (curNode.Value);
 		} // GetnullFlavorValueAtCursor(XmlNode curNode)
 		
-		internal Types.NullFlavor GetnullFlavor()
+		internal NullFlavor GetnullFlavor()
 		{
 			return GetnullFlavorAt(0);
 		} // GetnullFlavor()
 		
-		internal Types.NullFlavor nullFlavor
+		internal NullFlavor nullFlavor
 		{
 			get
 			{
@@ -728,13 +728,13 @@ namespace GalraNo.Hie.Discrete.Parsing.Types.CDA_R2_NormativeWebEdition2005
 		/// Null values are skipped, so the attribute is only created when there is a value to
 		/// write.
 		/// </summary>
-		internal void AddnullFlavor(Types.NullFlavor newValue)
+		internal void AddnullFlavor(NullFlavor newValue)
 		{
 			if (!newValue.IsNull())
 			{
 				AppendDomChild (NodeType.Attribute, "", "nullFlavor", newValue.ToString());
 			}
-		} // AddnullFlavor(Types.NullFlavor newValue)
+		} // AddnullFlavor(NullFlavor newValue)
 		
 		/// <summary>
 		/// typeCode is an unqualified attribute. A null newValue writes nothing.
@@ -1145,7 +1145,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Types.CDA_R2_NormativeWebEdition2005
 			/// Reads from the parent at each access. Reading it before the first MoveNext, or after
 			/// MoveNext returns false, uses an index that is out of range.
 			/// </summary>
-			internal Types.NullFlavor Current
+			internal NullFlavor Current
 			{
 				get
 				{

@@ -329,6 +329,12 @@ namespace ColorConversion
 	{
 		public uint[] Pixels;
 
+		// The row code of the reducers and raster operations reads the sample buffer as pf.
+		public uint[] pf
+		{
+			get { return Pixels; }
+		}
+
 		public abstract void Attach (object raster, int offset, int rasterLength);
 		public abstract void Flush ();
 		public abstract uint[] Read ();

@@ -28,7 +28,7 @@ namespace ColorConversion
         {
             // The run-length storage check comes before the sample-size choice, so such channel
             // sets never get a per-sample accessor.
-            if (PixelStorage.GetStorageType(channels) == StorageType.RunLength)
+            if (PixelStorage.GetStorageType(channels) == PixelStorage.StorageType.RunLength)
             {
                 return new RunLengthAccessor();
             }

@@ -105,6 +105,11 @@ namespace ColorConversion
 		/// <summary>
 		/// Must run after the base conversion, since it blends into the bytes already in result.
 		/// </summary>
+		public void b(byte[] source, int srcOffset, byte[] result, int resOffset)
+		{
+			BlendExtraChannels(source, srcOffset, result, resOffset);
+		}
+
 		public void BlendExtraChannels(byte[] source, int srcOffset, byte[] result, int resOffset)
 		{
 			for (int channel = 0; channel < this.channelCount; channel++)

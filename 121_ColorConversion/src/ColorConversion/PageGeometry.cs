@@ -41,11 +41,11 @@ namespace ColorConversion
 					imGearROIMask.Left = page.DIB.Width - imGearROIMask.Left - imGearROIMask.Mask.Width;
 					// The mask pixels are flipped too; moving the bounds alone would not mirror
 					// the selected shape.
-					DibFlipper.FlipHorizontal(imGearROIMask.Mask);
+					DibFlipper.FlipHorizontal((RunLengthDib)imGearROIMask.Mask);
 					break;
 				case ImGearFlipModes.VERTICAL:
 					imGearROIMask.Top = page.DIB.Height - imGearROIMask.Top - imGearROIMask.Mask.Height;
-					DibFlipper.FlipVertical(imGearROIMask.Mask);
+					DibFlipper.FlipVertical((RunLengthDib)imGearROIMask.Mask);
 					break;
 				}
 			}
@@ -89,10 +89,10 @@ namespace ColorConversion
 			else if (page.ROI is ImGearROIMask)
 			{
 				ImGearROIMask imGearROIMask = (ImGearROIMask)page.ROI;
-				RunLengthDib mask = imGearROIMask.Mask;
+				RunLengthDib mask = (RunLengthDib)imGearROIMask.Mask;
 				int i = mask.Width * width / page.DIB.Width;
 				int num = mask.Height * height / page.DIB.Height;
-				imGearROIMask.InternalMask = DibResampler.ResizeDib(imGearROIMask.Mask, i, num, ImGearInterpolationOptions.GetDefault(ImGearInterpolations.NONE));
+				imGearROIMask.InternalMask = (RunLengthDib)DibResampler.ResizeDib(mask, i, num, ImGearInterpolationOptions.GetDefault(ImGearInterpolations.NONE));
 			}
 		}
 	}

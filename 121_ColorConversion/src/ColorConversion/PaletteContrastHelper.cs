@@ -81,7 +81,7 @@ namespace ColorConversion
 				tempArr[ dst_pos ] = src.Width;
 				++dst_pos;
 				tempArr[ dst_pos ] = src.Width;
-				tempArr[ 0 ] = dst_pos;
+				tempArr[ 0 ] = dst_pos + 1;
                 src.RowRuns[line] = PixelStorage.CompactRow(tempArr);
 			}
 		}
@@ -164,7 +164,7 @@ namespace ColorConversion
 				tempArr[ dst_pos ] = src.Width;
 				++dst_pos;
 				tempArr[ dst_pos ] = src.Width;
-				tempArr[ 0 ] = dst_pos;
+				tempArr[ 0 ] = dst_pos + 1;
                 tmpBmp.RowRuns[line] = PixelStorage.CompactRow(tempArr);
 			}
 

@@ -59,6 +59,19 @@ private void CreateBlender() {
                 blender = AlphaBlender.GetBlender(RasterBlendingFactory.OperatingLimits.ColorDepth);
 }
 
+/// <summary>
+/// Source and buffer share the page's pixel layout; spot blending works on colour and extra
+/// channels, so the alpha index is passed as the colour space gives it.
+/// </summary>
+public SpotChannelBlender(ImageGear.Core.ImGearColorSpace colorSpace, int channelCount, ImageGear.Core.ImGearExtraChannelInfo[] extraChannels)
+                : base(channelCount, colorSpace.AlphaIndex, channelCount, colorSpace.AlphaIndex) {
+                SetColorSpace(colorSpace);
+                SetExtraChannels(extraChannels);
+                CreateConverters();
+                CreateBlender();
+                spotColor = new uint[RgbColorSpace.ColorChannelCount];
+}
+
 public override void Attach(ImageGear.Core.ImGearArrayRef sourceRaster, int rasterLength) {
                 base.Attach(sourceRaster, rasterLength);
 

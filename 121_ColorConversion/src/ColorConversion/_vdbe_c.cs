@@ -792,6 +792,17 @@ namespace ImageGear.Core
         {
             return true;
         }
+
+        // The names the page display uses for IsReadable and IsWritable.
+        internal bool IsImageArea()
+        {
+            return IsReadable();
+        }
+
+        internal bool HasRasterPages()
+        {
+            return IsWritable();
+        }
     }
 
     public class ImGearRasterPage : ImGearPage, ICloneable
@@ -875,6 +886,12 @@ namespace ImageGear.Core
                 }
                 return null;
             }
+        }
+
+        // The page display's name for LUT.
+        internal ImGearLUT DisplayLUT
+        {
+            get { return LUT; }
         }
 
         /// <summary>

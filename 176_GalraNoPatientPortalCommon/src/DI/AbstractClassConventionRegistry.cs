@@ -18,7 +18,13 @@ namespace GalraNo.PatientPortal.Common.DI
     {
         private class Scanner : IRegistrationConvention
         {
-            void IRegistrationConvention.Process(Type type, Registry registry)
+            void IRegistrationConvention.ScanTypes(StructureMap.Graph.Scanning.TypeSet types, Registry registry)
+            {
+                foreach (Type type in types.AllTypes())
+                    Process(type, registry);
+            }
+
+            private void Process(Type type, Registry registry)
             {
                 if( type == null )
                     throw new ArgumentNullException("type");

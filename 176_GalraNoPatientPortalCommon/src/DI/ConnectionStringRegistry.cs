@@ -1,4 +1,5 @@
 using GalraNo.Core.DI;
+using StructureMap;
 using StructureMap.Configuration.DSL;
 using StructureMap.Pipeline;
 using System.Configuration;
@@ -24,7 +25,7 @@ namespace GalraNo.PatientPortal.Common.DI
             foreach (ConnectionStringSettings css in connectionStrings)
             {
                 this.For<ConnectionStringSettings>().LifecycleIs(new SingletonLifecycle()).Use(css).Named("ConnectionStringSettings/" + css.Name);
-                this.For<string>().LifecycleIs(new SingletonLifecycle()).Use(css.ConnectionString).Named("ConnectionStrings/" + css.Name);
+                this.For<string>().LifecycleIs(new SingletonLifecycle()).Use<string>(css.ConnectionString).Named("ConnectionStrings/" + css.Name);
             }
         }
 

@@ -25,8 +25,13 @@ namespace GalraNo.PatientPortal.Common.DI
             {
                 m_DefaultServicesBaseAddress = defaultServiceBaseAddress;
             }
+            void IRegistrationConvention.ScanTypes(StructureMap.Graph.Scanning.TypeSet types, Registry registry)
+            {
+                foreach (Type type in types.AllTypes())
+                    Process(type, registry);
+            }
 
-            void IRegistrationConvention.Process(Type type, Registry registry)
+            private void Process(Type type, Registry registry)
             {
                 if( type == null )
                     throw new ArgumentNullException("type");
@@ -58,7 +63,7 @@ namespace GalraNo.PatientPortal.Common.DI
                             .For(leafServiceType)
                             .LifecycleIs(new UniquePerRequestLifecycle())
                             .Use(concreteType)
-                            .CtorDependency<string>("baseAddress")
+                            .Ctor<string>("baseAddress")
                             .Is(m_DefaultServicesBaseAddress);
 
                         // we're done

@@ -1,6 +1,7 @@
 using System;
 using System.Linq;
 using System.Reflection;
+using StructureMap;
 using StructureMap.Configuration.DSL;
 using StructureMap.Graph;
 
@@ -28,8 +29,13 @@ namespace GalraNo.PatientPortal.Common.DI
             }
 
             #region IRegistrationConvention Members
+            void IRegistrationConvention.ScanTypes(StructureMap.Graph.Scanning.TypeSet types, Registry registry)
+            {
+                foreach (Type type in types.AllTypes())
+                    Process(type, registry);
+            }
 
-            void IRegistrationConvention.Process(Type type, Registry registry)
+            private void Process(Type type, Registry registry)
             {
                 if (type == null) throw new ArgumentNullException("type");
                 if (registry == null) throw new ArgumentNullException("registry");

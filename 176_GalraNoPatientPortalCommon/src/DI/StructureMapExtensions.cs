@@ -22,7 +22,7 @@ namespace GalraNo.PatientPortal.Common.DI
             if (container == null) throw new ArgumentNullException("container");
             // Every resolve of TFrom returns this same instance, even when it is null, because the
             // singleton lifecycle is applied to a concrete value.
-            container.Configure(cfg => cfg.For<TFrom>().LifecycleIs(new SingletonLifecycle()).Use(instance));
+            container.Configure(cfg => cfg.For<TFrom>().LifecycleIs(new SingletonLifecycle()).UseInstance(new ObjectInstance(instance)));
         }
 
         /// <summary>
@@ -54,7 +54,7 @@ namespace GalraNo.PatientPortal.Common.DI
             if (string.IsNullOrEmpty(name)) throw new ArgumentNullException("name");
             // This adds a named instance beside any default for T, so resolving by this name
             // returns the given object.
-            container.Configure(cfg => cfg.For<T>().LifecycleIs(new SingletonLifecycle()).Use(instance).Named(name));
+            container.Configure(cfg => cfg.For<T>().LifecycleIs(new SingletonLifecycle()).UseInstance(new ObjectInstance(instance).Named(name)));
         }
 
         /// <summary>
@@ -198,7 +198,7 @@ namespace GalraNo.PatientPortal.Common.DI
         {
             // Unlike the other overloads, this one never checks container. The factory runs on
             // every resolve because of the per-request lifecycle.
-            container.Configure(cfg => cfg.For<T>().LifecycleIs(new UniquePerRequestLifecycle()).Use(factoryFunction));
+            container.Configure(cfg => cfg.For<T>().LifecycleIs(new UniquePerRequestLifecycle()).Use(() => factoryFunction()));
         }
     }
 }

@@ -166,6 +166,12 @@ namespace GalraNo.PatientPortal.Contract.PHR
         [OperationContract]
         int CheckPhrFailedAggregation(Guid personId,Guid practiceId);
 
+        [OperationContract]
+        CcdaLogData GetPracticeIdFromClientSiteId(string clientId);
+
+        [OperationContract]
+        bool InserCCDADataIntoLog(CcdaLogData ccdaLogData);
+
     }
 
     /// <summary>

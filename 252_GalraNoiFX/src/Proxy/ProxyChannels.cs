@@ -224,6 +224,13 @@ namespace GalraNo.iFX.Proxy
             {
                 callTimeout = DebugTimeout;
             }
+            // A proxy whose constructor opens the channel again after its base class did drops
+            // the earlier channel and factory, so its calls go to the address given last.
+            if (Factory != null)
+            {
+                CloseChannel();
+                CloseFactory();
+            }
             // The factory must exist before Channel is read, because the getter creates the
             // channel from Factory.
             Factory = CreateFactory(baseAddress, callTimeout, maxMessageSize);

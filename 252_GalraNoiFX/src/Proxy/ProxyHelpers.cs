@@ -22,7 +22,7 @@ namespace GalraNo.iFX.Proxy
         {
             // The token is the current UTC time as text, encrypted. The text format follows the
             // current culture's date and time settings.
-            get { return NGAES.Encrypt(DateTime.Now.ToUniversalTime().ToString(), AESKEY); }
+            get { return NGEncrypt.EncryptAES(DateTime.Now.ToUniversalTime().ToString(), AESKEY); }
         }
         public static string SessionId
         {
@@ -39,12 +39,12 @@ namespace GalraNo.iFX.Proxy
         /// </summary>
         public static string EncryptPassword(String loginId, String password)
         {
-            return NGAES.Encrypt(password, AESKEY);
+            return NGEncrypt.EncryptAES(password, AESKEY);
         }
 
         public static string EncryptPin(String pinId)
         {
-            return NGAES.Encrypt(pinId, AESKEY);
+            return NGEncrypt.EncryptAES(pinId, AESKEY);
         }
 
     }

@@ -2098,21 +2098,21 @@ namespace ImageGear.Display
 						// path, because the check compares BaseType exactly.
 						if (internalPage.GetType().BaseType == typeof(ImGearVectorPage))
 						{
-							ImGearVectorPageDrawInfo drawInfo = new ImGearVectorPageDrawInfo(objWrapper, validRect, image_orientation);
+							IGVectorDraw drawInfo = new IGVectorDraw(new IGGraphics(objWrapper.GetGraphics(), pageView), validRect, image_orientation);
 							if (pageView != null && doUpdate != false)
 							{
-								drawInfo.DrawInvalid.Left = 0;
-								drawInfo.DrawInvalid.Top = 0;
-								drawInfo.DrawInvalid.Right = pageView.ClientRectangle.Right + 1;
-								drawInfo.DrawInvalid.Bottom = pageView.ClientRectangle.Bottom + 1;
-								drawInfo.BackgroundColorRed = display.Background.Color.Red;
-								drawInfo.BackgroundColorGreen = display.Background.Color.Green;
-								drawInfo.BackgroundColorBlue = display.Background.Color.Blue;
-								drawInfo.BackgroundColorFlag = (display.Background.Mode == ImGearBackgroundModes.NONE) ? false : true;
+								drawInfo.WindowRect.Left = 0;
+								drawInfo.WindowRect.Top = 0;
+								drawInfo.WindowRect.Right = pageView.ClientRectangle.Right + 1;
+								drawInfo.WindowRect.Bottom = pageView.ClientRectangle.Bottom + 1;
+								drawInfo.BkRed = display.Background.Color.Red;
+								drawInfo.BkGreen = display.Background.Color.Green;
+								drawInfo.BkBlue = display.Background.Color.Blue;
+								drawInfo.IsBkGnd = (display.Background.Mode == ImGearBackgroundModes.NONE) ? false : true;
 								if (pageView is Control)
 								{
 									Control control = (Control) pageView;
-									drawInfo.HWnd = control.Handle;
+									drawInfo.HWND = control.Handle;
 								}
 
 								if (pageView.IsScrollBarVisible(ImGearScrollBarType.HORIZONTAL))
@@ -2121,24 +2121,24 @@ namespace ImageGear.Display
 									{
 										// The invalid area's top is moved up by the height of the
 										// horizontal scroll bar when that bar is visible.
-										drawInfo.DrawInvalid.Top -= pageView.GetScrollBarDimensions(ImGearScrollBarType.HORIZONTAL).cY;
+										drawInfo.WindowRect.Top -= pageView.GetScrollBarDimensions(ImGearScrollBarType.HORIZONTAL).cY;
 									}
 								}
 
 							}
 							else
 							{
-								drawInfo.DrawInvalid.Left = display.DestRect.Left;
-								drawInfo.DrawInvalid.Top = display.DestRect.Top;
-								drawInfo.DrawInvalid.Right = display.DestRect.Right;
-								drawInfo.DrawInvalid.Bottom = display.DestRect.Bottom;
-								drawInfo.BackgroundColorRed = 255;
-								drawInfo.BackgroundColorGreen = 255;
-								drawInfo.BackgroundColorBlue = 255;
+								drawInfo.WindowRect.Left = display.DestRect.Left;
+								drawInfo.WindowRect.Top = display.DestRect.Top;
+								drawInfo.WindowRect.Right = display.DestRect.Right;
+								drawInfo.WindowRect.Bottom = display.DestRect.Bottom;
+								drawInfo.BkRed = 255;
+								drawInfo.BkGreen = 255;
+								drawInfo.BkBlue = 255;
 							}
 
 							ImGearVectorPage vPage = (ImGearVectorPage) internalPage;
-							vPage.MakeDrawInfoEx(drawInfo);
+							vPage.AcceptDraw(drawInfo);
 						}
 						else
 						{
@@ -3645,7 +3645,7 @@ namespace ImageGear.Display
 				ImGearInterpolations interpolationType = GetInterpolation(antiAlias);
 				// Colour interpolation applies only to images that are not indexed. Indexed images
 				// always use the black, white or grayscale options.
-				if (!(dib is IndexedDIB))
+				if (!(dib is App.Metadata.RunLengthDib))
 				{
 					if (colorAntiAlias.Method == ImGearColorAliasModes.INTERPOLATE)
 					{

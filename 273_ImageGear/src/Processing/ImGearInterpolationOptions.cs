@@ -44,6 +44,22 @@ namespace ImageGear.Processing
             this.colorMode = colorMode;
         }
 
+        /// <summary>
+        /// The interpolation type, as the resamplers read it.
+        /// </summary>
+        internal ImGearInterpolations yy
+        {
+            get { return interpolationType; }
+        }
+
+        /// <summary>
+        /// The colour mode as an alias mode: B, the colour interpolation mode, interpolates.
+        /// </summary>
+        internal IGColorAliasModes yz
+        {
+            get { return colorMode == global::A.FL.B ? IGColorAliasModes.INTERPOLATE : IGColorAliasModes.NONE; }
+        }
+
         public static ImGearInterpolationOptions GetDefault(ImGearInterpolations interpolationType)
         {
             // Undefined values raise an error, so the table index is always within range.

@@ -83,6 +83,14 @@ namespace App.Metadata
 			namedRules.Add(new NamedRule(@"OEM",new RuleDelegate(CheckOem)));
 		}
 
+		public ImGearLicenseType LicenseType
+		{
+			get
+			{
+				return licenseType;
+			}
+		}
+
 		private bool IsOEMLicense
 		{
 			get

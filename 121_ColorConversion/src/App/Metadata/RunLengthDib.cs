@@ -1,6 +1,6 @@
 using System;
 
-using A = ImageGear.Core;
+using IG = ImageGear.Core;
 
 namespace App.Metadata
 {
@@ -9,7 +9,7 @@ namespace App.Metadata
   /// written. Element 0 of a row holds the count of used elements, then transition positions follow
   /// in ascending order, and three copies of the width close the row.
   /// </summary>
-  internal class RunLengthDib : A.ImGearDIB
+  internal class RunLengthDib : IG.ImGearDIB
   {
     /// <summary>
     /// A null entry is read as an all-foreground row, as GetRowPixel and DrawRow show.
@@ -21,13 +21,13 @@ namespace App.Metadata
     public static readonly int ForegroundValue = 1;
     public static readonly int BackgroundValue = 0;
 
-    public RunLengthDib(int width, int height, A.ImGearColorSpace colorSpace, bool allocPixels) :
+    public RunLengthDib(int width, int height, IG.ImGearColorSpace colorSpace, bool allocPixels) :
       base(width, height, colorSpace, DefaultChannelDepths)
     {
       // Validate color space.
-      if (!A.ImGearColorSpace.IsSingleChannel(colorSpace))
-        A.ImGearException.ThrowError(
-          A.ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE,
+      if (!IG.ImGearColorSpace.IsSingleChannel(colorSpace))
+        IG.ImGearException.ThrowError(
+          IG.ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE,
           "Specified colorspace not compatible with given channels structure.",
           (int) colorSpace.Value);
 
@@ -50,7 +50,7 @@ namespace App.Metadata
       RowRuns = new int[PixelHeight][];
     }
 
-    protected override void CopyImageTo(A.ImGearDIB dib)
+    protected override void CopyImageTo(IG.ImGearDIB dib)
     {
       var dstDib = (RunLengthDib) dib;
       // Copying is skipped when either side has no row table, and the destination row table is not
@@ -65,45 +65,45 @@ namespace App.Metadata
     // -----------------------------------------------------------------
     // Access to image
     // -----------------------------------------------------------------
-    public override A.ImGearArrayRef GetImage()
+    public override IG.ImGearArrayRef GetImage()
     {
-      return new A.ImGearArrayRef(RowRuns);
+      return new IG.ImGearArrayRef(RowRuns);
     }
 
-    public override A.ImGearArrayRef GetRaster(int row)
+    public override IG.ImGearArrayRef GetRaster(int row)
     {
-      return new A.ImGearArrayRef(RowRuns[row]);
+      return new IG.ImGearArrayRef(RowRuns[row]);
     }
 
-    public override A.ImGearPixel GetPixelCopy(int xPos, int yPos)
+    public override IG.ImGearPixel GetPixelCopy(int xPos, int yPos)
     {
       ValidateCoordinates(xPos, yPos);
-      var pixel = new A.ImGearPixel(DefaultChannelDepths.Length, BitsPerChannel);
+      var pixel = new IG.ImGearPixel(DefaultChannelDepths.Length, BitsPerChannel);
       pixel[0] = ReadPixel(xPos, yPos);
       return pixel;
     }
 
-    public override void UpdatePixelFrom(int xPos, int yPos, A.ImGearPixel pixel)
+    public override void UpdatePixelFrom(int xPos, int yPos, IG.ImGearPixel pixel)
     {
       ValidateCoordinates(xPos, yPos);
       WritePixel(xPos, yPos, pixel[0]);
     }
 
-    public override A.ImGearPixelArray GetRowCopy(int xPos, int yPos, int pixelsQty)
+    public override IG.ImGearPixelArray GetRowCopy(int xPos, int yPos, int pixelsQty)
     {
       ValidateCoordinates(xPos, yPos);
       // Clamps the count to the row end, so a request past the right edge comes back shorter, not
       // out of range.
       pixelsQty = Math.Min(pixelsQty, PixelWidth - xPos);
       if (pixelsQty <= 0)
-        return new A.ImGearPixelArray(0, DefaultChannelDepths.Length, BitsPerChannel);
+        return new IG.ImGearPixelArray(0, DefaultChannelDepths.Length, BitsPerChannel);
 
-      var pixels = new A.ImGearPixelArray(pixelsQty, DefaultChannelDepths.Length, BitsPerChannel);
+      var pixels = new IG.ImGearPixelArray(pixelsQty, DefaultChannelDepths.Length, BitsPerChannel);
       DrawRow(RowRuns[yPos], xPos, xPos + pixelsQty, pixels, 0);
       return pixels;
     }
 
-    public override void UpdateRowFrom(int xPos, int yPos, A.ImGearPixelArray pixels)
+    public override void UpdateRowFrom(int xPos, int yPos, IG.ImGearPixelArray pixels)
     {
       ValidateCoordinates(xPos, yPos);
       int pixelQty = Math.Min(pixels.PixelCount, PixelWidth - xPos);
@@ -113,20 +113,20 @@ namespace App.Metadata
       RowRuns[yPos] = RewriteRow(RowRuns[yPos], xPos, pixels, 0, pixelQty);
     }
 
-    public override A.ImGearPixelArray GetColumnCopy(int xPos, int yPos, int pixelsQty)
+    public override IG.ImGearPixelArray GetColumnCopy(int xPos, int yPos, int pixelsQty)
     {
       ValidateCoordinates(xPos, yPos);
       pixelsQty = Math.Min(pixelsQty, PixelHeight - yPos);
       if (pixelsQty <= 0)
-        return new A.ImGearPixelArray(0, DefaultChannelDepths.Length, BitsPerChannel);
+        return new IG.ImGearPixelArray(0, DefaultChannelDepths.Length, BitsPerChannel);
 
-      var pixels = new A.ImGearPixelArray(pixelsQty, DefaultChannelDepths.Length, BitsPerChannel);
+      var pixels = new IG.ImGearPixelArray(pixelsQty, DefaultChannelDepths.Length, BitsPerChannel);
       for (int i = 0, j = yPos; i < pixelsQty; i++, j++)
         pixels[i, 0] = GetRowPixel(RowRuns[j], xPos);
       return pixels;
     }
 
-    public override void UpdateColumnFrom(int xPos, int yPos, A.ImGearPixelArray pixels)
+    public override void UpdateColumnFrom(int xPos, int yPos, IG.ImGearPixelArray pixels)
     {
       ValidateCoordinates(xPos, yPos);
       int pixelQty = Math.Min(pixels.PixelCount, PixelHeight - yPos);
@@ -137,7 +137,7 @@ namespace App.Metadata
         WritePixel(xPos, yPos, pixels[i, 0]);
     }
 
-    public override A.ImGearPixelArray GetLineCopy(int xStart, int yStart, int xEnd, int yEnd)
+    public override IG.ImGearPixelArray GetLineCopy(int xStart, int yStart, int xEnd, int yEnd)
     {
       ValidateCoordinates(xStart, yStart);
       ValidateCoordinates(xEnd, yEnd);
@@ -146,7 +146,7 @@ namespace App.Metadata
       int dy = yEnd - yStart;
       int sx = Math.Sign(dx), sy = Math.Sign(dy);
       int mx = Math.Abs(dx), my = Math.Abs(dy);
-      var pixelPresence = new A.ImGearPixelArray(Math.Max(mx, my), DefaultChannelDepths.Length, BitsPerChannel);
+      var pixelPresence = new IG.ImGearPixelArray(Math.Max(mx, my), DefaultChannelDepths.Length, BitsPerChannel);
       if (my <= mx)
       {
         // horizontal drawing
@@ -184,7 +184,7 @@ namespace App.Metadata
       return pixelPresence;
     }
 
-    public override void UpdateLineFrom(int xStart, int yStart, int xEnd, int yEnd, A.ImGearPixelArray pixels)
+    public override void UpdateLineFrom(int xStart, int yStart, int xEnd, int yEnd, IG.ImGearPixelArray pixels)
     {
       ValidateCoordinates(xStart, yStart);
       ValidateCoordinates(xEnd, yEnd);
@@ -233,7 +233,7 @@ namespace App.Metadata
       }
     }
 
-    public override A.ImGearPixelArray GetAreaCopy(int xStart, int yStart, int xEnd, int yEnd)
+    public override IG.ImGearPixelArray GetAreaCopy(int xStart, int yStart, int xEnd, int yEnd)
     {
       ValidateCoordinates(xStart, yStart);
       int rW = xEnd - xStart;
@@ -241,10 +241,10 @@ namespace App.Metadata
       // A zero width or height returns an empty array before the far corner is checked. The far
       // corner is exclusive, so it is checked at (xEnd-1, yEnd-1).
       if (rW == 0 || rH == 0)
-        return new A.ImGearPixelArray(0, DefaultChannelDepths.Length, BitsPerChannel);
+        return new IG.ImGearPixelArray(0, DefaultChannelDepths.Length, BitsPerChannel);
 
       ValidateCoordinates(xEnd - 1, yEnd - 1);
-      var pixels = new A.ImGearPixelArray(rW * rH, DefaultChannelDepths.Length, BitsPerChannel);
+      var pixels = new IG.ImGearPixelArray(rW * rH, DefaultChannelDepths.Length, BitsPerChannel);
       // Rows are stored bottom-up against the area's y, so the band is taken from
       // PixelHeight-yEnd. With height 10 and y 2..5, rows 5..7 are read.
       yStart = PixelHeight - yEnd;
@@ -254,7 +254,7 @@ namespace App.Metadata
       return pixels;
     }
 
-    public override void UpdateAreaFrom(int xStart, int yStart, int xEnd, int yEnd, A.ImGearPixelArray pixels)
+    public override void UpdateAreaFrom(int xStart, int yStart, int xEnd, int yEnd, IG.ImGearPixelArray pixels)
     {
       ValidateCoordinates(xStart, yStart);
       int rW = xEnd - xStart;
@@ -393,7 +393,7 @@ namespace App.Metadata
       }
     }
 
-    public int[] RewriteRow(int[] row, int pos, A.ImGearPixelArray pixels, int toffset, int btw)
+    public int[] RewriteRow(int[] row, int pos, IG.ImGearPixelArray pixels, int toffset, int btw)
     {
       int rlIndex = 1;
       int outRlIndex = 1;
@@ -445,7 +445,7 @@ namespace App.Metadata
     /// Adds a transition at every position where the pixel colour changes across n pixels from
     /// offset. It advances k, the next free slot in rl.
     /// </summary>
-    private void UpdateRow_bitmap_2_runs(A.ImGearPixelArray pixels, int offset, int n, int[] rl, int j, ref int k)
+    private void UpdateRow_bitmap_2_runs(IG.ImGearPixelArray pixels, int offset, int n, int[] rl, int j, ref int k)
     {
       int curPixelVal = ParityOf(pixels[offset, 0]);
       int i = offset + n;
@@ -462,7 +462,7 @@ namespace App.Metadata
       }
     }
 
-    private void DrawRow(int[] rlRow, int i, int j, A.ImGearPixelArray rowPixels, int k)
+    private void DrawRow(int[] rlRow, int i, int j, IG.ImGearPixelArray rowPixels, int k)
     {
       if (PixelStorage.b(rlRow))
       {

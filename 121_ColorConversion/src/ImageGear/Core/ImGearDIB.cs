@@ -392,7 +392,7 @@ namespace ImageGear.Core
 
             // One-bit channel layouts get a run-length DIB, which ignores the channels array;
             // every other layout gets an array-backed DIB.
-            if( PixelStorage.GetStorageType( channels ) == StorageType.OneBit )
+            if( PixelStorage.GetStorageType( channels ) == PixelStorage.StorageType.OneBit )
             {
                 return new RunLengthDib( width, height, colors, allocateBits );
             }

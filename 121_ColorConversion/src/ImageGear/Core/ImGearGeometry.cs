@@ -21,6 +21,18 @@ namespace ImageGear.Core
 			get { return this.m_cY; }
 			set { this.m_cY = value; }
 		}
+
+		public Int32 cX
+		{
+			get { return this.m_cX; }
+			set { this.m_cX = value; }
+		}
+
+		public Int32 cY
+		{
+			get { return this.m_cY; }
+			set { this.m_cY = value; }
+		}
 	}
 
 	/// <summary>

@@ -195,6 +195,11 @@ namespace ImageGear.Core
             return (node as ImGearMetadataLeaf);
         }
 
+        internal ImGearMetadataLeaf FindNode(Enum[] path)
+        {
+            return LookUpLeaf2(path);
+        }
+
         internal ImGearMetadataTree GetTree(int tag)
         {
             ImGearMetadataNode node = LookUp(tag);

@@ -209,7 +209,20 @@ namespace ImageGear.Core
 		/// <summary>
 		/// The color space for the Image is unknown.
 		/// </summary>
-		Unknown = Extra
+		Unknown = Extra,
+
+		// Names the colour-conversion and display code uses for the members above.
+		None = NONE,
+		Null = NONE,
+		I = Indexed,
+		Gy = Grayscale,
+		Lab = LAB,
+		HSV = IHS,
+		Y = YIQ,
+		YCC = YCbCr,
+		Luv = YUV,
+		P = CMY,
+		DIC = Extra
 	}
 
 	/// <summary>
@@ -429,7 +442,8 @@ namespace ImageGear.Core
 		/// <summary>
 		/// The image is flipped vertically.
 		/// </summary>
-		VERTICAL
+		VERTICAL,
+		FLIP_HORIZONTAL = HORIZONTAL
 	};
 
 	/// <summary>
@@ -704,6 +718,9 @@ namespace ImageGear.Core
     {
         int Width { get; set; }
         int Height { get; set; }
+        // The names the display and the codecs use for Width and Height.
+        int cX { get; set; }
+        int cY { get; set; }
     }
 
     /// <summary>

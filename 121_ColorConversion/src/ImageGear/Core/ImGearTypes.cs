@@ -6,7 +6,8 @@ namespace ImageGear.Core
 	internal enum IGByteOrder
 	{
 		LITTLE_ENDIAN,
-		BIG_ENDIAN
+		BIG_ENDIAN,
+		Intel = LITTLE_ENDIAN
 	}
 
 	internal enum IGSeekOrigin

@@ -40,5 +40,9 @@ namespace ImageGear.Core {
                 m_addWarn(new ImGearWarning(errCode, desc));
             }
         }
+
+        internal static void Throw(ImGearErrorCodes errCode, string desc) {
+            Warning(errCode, desc);
+        }
     }
 }

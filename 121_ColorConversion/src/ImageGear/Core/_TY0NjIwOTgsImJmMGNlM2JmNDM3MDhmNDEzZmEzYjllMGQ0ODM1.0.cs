@@ -3,6 +3,7 @@ using App.Metadata;
 
 namespace ImageGear.Core
 {
+#if VECTOR_ORIENTATION_ENUM // ImGearOrientationModes of another version: the one in ImGearTypes.2.cs is built
 	/// <summary>
 	/// Enumerates vector orientation options.
 	/// </summary>
@@ -22,6 +23,7 @@ namespace ImageGear.Core
 		/// </summary>
 		MirroredVert	= 2
 	}
+#endif
 
     /// <summary>
     /// Rendering context passed to AcceptDraw. It holds the target, the device rectangle, the
@@ -246,6 +248,12 @@ namespace ImageGear.Core
         internal virtual ImGearRasterPage CreateRasterPage()
         {
             return null;
+        }
+
+        // The page display's name for CreateRasterPage.
+        internal ImGearRasterPage GetRasterPage()
+        {
+            return CreateRasterPage();
         }
         internal abstract void AcceptCrop(IBoundedObject Parameter);
 

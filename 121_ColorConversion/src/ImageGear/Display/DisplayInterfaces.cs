@@ -71,7 +71,11 @@ namespace ImageGear.Display {
 	/// <summary>
 	/// The background is displayed underneath the image and outside the image bounds.
 	/// </summary>
-	BEYOND_IMAGE
+	BEYOND_IMAGE,
+	/// <summary>
+	/// The default: the background is displayed both under the image and beyond it.
+	/// </summary>
+	PATTERN = UNDER_IMAGE | BEYOND_IMAGE
   };
 
 	/// <summary>
@@ -287,6 +291,7 @@ namespace ImageGear.Display {
 	bool IsScrollBarVisible(ImGearScrollBarType scrollBarType);
 	void ShowScrollBar(ImGearScrollBarType scrollBarType, bool state);
 	void EnableScrollBar(ImGearScrollBarType scrollBarType, bool state);
+	bool IsScrollBarEnabled(ImGearScrollBarType scrollBarType);
 	ImGearSize  GetScrollBarDimensions(ImGearScrollBarType scrollBarType);
 	ImGearRectangle ClientRectangle
 	{ get; }

@@ -91,6 +91,10 @@ namespace ImageGear.Display
 			}
 		}
 
+		float IGraphicsTarget.PixelsPerMeterX { get { return ppmX; } }
+
+		float IGraphicsTarget.PixelsPerMeterY { get { return ppmY; } }
+
 		public void DrawImage(Image image, int x, int y)
 		{
 			graphics.DrawImage(image, x, y);

@@ -243,6 +243,12 @@ namespace ImageGear.Formats
 			return null;
 		}
 
+		// The metadata head's name for FindMetadata.
+		internal IMetadataAccessor GetFilterProvider( ImGearMetadataFormats frmt )
+		{
+			return FindMetadata( frmt );
+		}
+
 		internal void AddMetadata( IMetadataAccessor feature )
 		{
 			this.agr.Add( feature );

@@ -145,7 +145,7 @@ namespace ImageGear.Formats
 
             // Merging happens only when the metadata was built for the same format as the source
             // file; otherwise the call silently writes nothing.
-            if (destFormatFilter.ID != ImGearFormats.UNKNOWN && destFormatFilter.ID == metadata.Child.Format)
+            if (destFormatFilter.ID != ImGearFormats.UNKNOWN && (int)destFormatFilter.ID == (int)metadata.Child.Format)
             {
                 iancStream.Seek(0, IGSeekOrigin.BEGIN);
                 destFormatFilter.MergeImageAndMetadataToFile(iancStream, dstream, metadata);

@@ -7,5 +7,6 @@ public enum ImGearContrastModes
 {
 	PALETTE,
 	PIXEL,
-	AUTO
+	AUTO,
+	COLOR = PALETTE
 }

@@ -14,5 +14,14 @@ public enum ImGearMergeModes
 	XOR,
 	ADD_SIGN_CENTERED,
 	NOT,
-	OVER
+	OVER,
+	// Modes of the bilevel run-length merge (RasterMerger); the first four name the modes above.
+	Add = ADD,
+	And = AND,
+	Or = OR,
+	Over = OVER,
+	Copy = 10,
+	AndR,
+	AndNot,
+	OrNot
 }

@@ -6,5 +6,6 @@ namespace ImageGear.Processing;
 public enum ImGearRotationModes
 {
 	CLIP,
-	EXPAND
+	EXPAND,
+	CLIP_IMAGE = CLIP
 }

@@ -228,6 +228,12 @@ public sealed class ImGearWhiteBalance
 		}
 		return result;
 	}
+	// The camera-raw colour matrix builder's name for GetIlluminantTemperature.
+	internal static double GetTempFromIlluminant(ImGearIlluminant illuminant)
+	{
+		return GetIlluminantTemperature(illuminant);
+	}
+
 	internal static double GetIlluminantTemperature(ImGearIlluminant illuminant)
 	{
 		switch (illuminant)

@@ -316,7 +316,25 @@ namespace GalraNo.Hie.Discrete.Parsing.Utils
    */
   public class StringParseException : SchemaTypeException
   {
+    /*
+     * What made the text unreadable
+     */
+    public enum ECause
+    {
+      IllegalChar,
+      IllegalDate
+    }
+
     private int position;
+    private ECause cause;
+
+    /*
+     * Constructor naming the cause of the failure
+     */
+    public StringParseException(string text, ECause newcause) : base(text)
+    {
+      cause = newcause;
+    }
 
     /*
      * Constructor for general schema type exception

@@ -24,7 +24,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
         /// A new lookup is built on every read. Both anesthesia document types map to the same
         /// single section template.
         /// </summary>
-        internal override ILookup<ImportableDocType, string[]> LookupSectionTemplates
+        internal override Lookup<ImportableDocType, string[]> LookupSectionTemplates
         {
             get
             {
@@ -43,7 +43,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
                             new[] { "2.16.840.1.113883.10.20.22.2.25" }
                     }
                 };
-                return importableDocTypeSectionTemplates.ToLookup(o => o.DocType, o => o.SectionTemplateIds);
+                return (Lookup<ImportableDocType, string[]>)importableDocTypeSectionTemplates.ToLookup(o => o.DocType, o => o.SectionTemplateIds);
             }
         }
 

@@ -23,7 +23,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
         /// Overrides the cached base table with a lookup rebuilt on every read. Both anesthesia
         /// document types map to the same single section template.
         /// </summary>
-        internal override ILookup<ImportableDocType, string[]> LookupSectionTemplates
+        internal override Lookup<ImportableDocType, string[]> LookupSectionTemplates
         {
             get
             {
@@ -42,7 +42,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
                             new[] { "2.16.840.1.113883.10.20.22.2.25" }
                     }
                 };
-                return importableDocTypeSectionTemplates.ToLookup(o => o.DocType, o => o.SectionTemplateIds);
+                return (Lookup<ImportableDocType, string[]>)importableDocTypeSectionTemplates.ToLookup(o => o.DocType, o => o.SectionTemplateIds);
             }
         }
 

@@ -11,7 +11,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
     using AssignedEntityTelecomCollection = GalraNo.Hie.Discrete.Parsing.Types.CDA_R2_NormativeWebEdition2005.POCD_MT000040_AssignedEntity.telecomCollection;
 
     /// <summary> Abstract base class containing parsing routines for elements common to the CDA. </summary>
-    internal abstract class CdaElementsParser
+    internal abstract partial class CdaElementsParser
     {
         /// <summary> Detects the information source of the specified object. </summary>
         /// <param name="data"> The deserialized object. </param>

@@ -2,9 +2,9 @@ using System;
 
 namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
 {
-    abstract class CdaElementsParser
+    abstract partial class CdaElementsParser
     {
-        protected static void AssignSourceId(dynamic hl7Entity, dynamic ngEntity)
+        protected void AssignSourceId(dynamic hl7Entity, dynamic ngEntity)
         {
             GalraNo.Core.Logging.Logger.Trace("AssignSourceId");
             // Leaves Id untouched when the id is absent, null-flavored, or lacks a non-empty root;

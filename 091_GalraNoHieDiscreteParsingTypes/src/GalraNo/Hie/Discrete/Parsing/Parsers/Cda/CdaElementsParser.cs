@@ -4,8 +4,6 @@ using System.Xml.Schema;
 using GalraNo.Core.Extensions;
 using GalraNo.Core.Logging;
 using GalraNo.Hie.Discrete.Model;
-using GalraNo.Hie.Discrete.Parsing.Core.Extensions;
-using GalraNo.Hie.Discrete.Parsing.Core.Factories;
 using GalraNo.Hie.Discrete.Parsing.Logging;
 using GalraNo.Hie.Discrete.Parsing.Types.CDA_R2_NormativeWebEdition2005;
 using GalraNo.Hie.Discrete.Parsing.Parsers.Extensions;

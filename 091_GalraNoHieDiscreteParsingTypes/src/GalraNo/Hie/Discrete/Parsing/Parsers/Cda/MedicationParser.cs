@@ -46,7 +46,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
             {
                 // Sources are resolved at three levels and combined by SelectSource together with
                 // the document-wide source.
-                InformationSource sectionInfoSource = DetectSource(medsSection, searchInEntries: true);
+                InformationSource sectionInfoSource = DetectSource(medsSection, checkInformant: true);
 
                 //Get substance administrations
                 IEnumerable<POCD_MT000040_SubstanceAdministration> substAdmins = GetSubstanceAdministrations(medsSection);
@@ -62,7 +62,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
 
                     // Entry-level source detection does not search nested entries, unlike the
                     // section-level call.
-                    InformationSource entryInformationSource = DetectSource(anSubsAdm, searchInEntries: false);
+                    InformationSource entryInformationSource = DetectSource(anSubsAdm, checkInformant: false);
 
                     //Get consumable
                     if (anSubsAdm.Hasconsumable())

@@ -31,7 +31,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
                 // template sets for it, and every set returned for the given doc types is passed
                 // on to the section search.
                 return lookupSectionTemplates ??
-                       (lookupSectionTemplates = new List<ImportableDocTypeSectionTemplate>
+                       (lookupSectionTemplates = (Lookup<ImportableDocType, string[]>)new List<ImportableDocTypeSectionTemplate>
                        {
                            new ImportableDocTypeSectionTemplate
                            {DocType = ImportableDocType.CccoPwh,

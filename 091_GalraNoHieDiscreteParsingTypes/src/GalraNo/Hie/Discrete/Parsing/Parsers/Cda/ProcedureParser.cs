@@ -286,15 +286,15 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
         /// <summary>
         /// Cached after the first read, so the template list is built once per parser instance.
         /// </summary>
-        private ILookup<ImportableDocType, string[]> lookupSectionTemplates;
+        private Lookup<ImportableDocType, string[]> lookupSectionTemplates;
 
-        internal override ILookup<ImportableDocType, string[]> LookupSectionTemplates
+        internal override Lookup<ImportableDocType, string[]> LookupSectionTemplates
         {
             get
             {
                 return lookupSectionTemplates ??
                        (lookupSectionTemplates =
-                           new List<ImportableDocTypeSectionTemplate>
+                           (Lookup<ImportableDocType, string[]>)new List<ImportableDocTypeSectionTemplate>
                            {
                                new ImportableDocTypeSectionTemplate
                                {

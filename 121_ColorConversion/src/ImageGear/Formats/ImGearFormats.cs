@@ -1,0 +1,54 @@
+// Written for the build from its callers (no declaration of it is in the repo).
+namespace ImageGear.Formats
+{
+    /// <summary>
+    /// File formats. ImGearMetadataFormats shares these numbers (ImGearMetadataHead casts between them).
+    /// </summary>
+    public enum ImGearFormats
+    {
+        UNKNOWN = 0,
+        BMP = 1,
+        BTR = 2,
+        CAL = 3,
+        CLP = 4,
+        CUT = 5,
+        DCX = 6,
+        DICOM = 7,
+        GEM = 8,
+        GIF = 9,
+        HDPHOTO = 10,
+        ICA = 11,
+        ICO = 12,
+        IFF = 13,
+        IMG = 14,
+        IMR = 15,
+        IMT = 16,
+        JP2 = 17,
+        JPG = 18,
+        JPX = 19,
+        KFX = 20,
+        LV = 21,
+        MJ2 = 22,
+        MODCA = 23,
+        MSP = 24,
+        NCR = 25,
+        PBM = 26,
+        PCD = 27,
+        PCX = 28,
+        PDF = 29,
+        PNG = 30,
+        PS = 31,
+        PSD = 32,
+        PTOCA = 33,
+        RAS = 34,
+        SCI = 35,
+        SGI = 36,
+        TGA = 37,
+        TIF = 38,
+        WBMP = 39,
+        WPG = 40,
+        XBM = 41,
+        XPM = 42,
+        XWD = 43,
+    }
+}

@@ -1,0 +1,199 @@
+using System;
+using ColorConversion;
+using ImageGear.Core;
+using App.Metadata;
+
+namespace ImageGear.Processing
+{
+	/// <summary>
+	/// Pixel operations on raster pages. Each one asks the Verifier first where it has a check and
+	/// throws IP_FUNCTION_NOT_APPLICABLE_TO_DIB on refusal, then runs the library's processing
+	/// class on the page's DIB and stores the result in the page.
+	/// </summary>
+	public sealed class ImGearRasterProcessing
+	{
+		private static readonly ImGearRasterProcessingVerifier verifier = new ImGearRasterProcessingVerifier();
+
+		private ImGearRasterProcessing()
+		{
+		}
+
+		public static ImGearRasterProcessingVerifier Verifier
+		{
+			get
+			{
+				return ImGearRasterProcessing.verifier;
+			}
+		}
+
+		private static void Require(bool applicable)
+		{
+			if (!applicable)
+			{
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
+			}
+		}
+
+		/// <summary>
+		/// Converts the page to the colour space; channel depths are chosen by the conversion
+		/// factory.
+		/// </summary>
+		public static void ConvertColorSpace(ImGearRasterPage page, ImGearColorSpace colorSpace)
+		{
+			Require(Verifier.CanApplyConvertColorSpace(page, colorSpace));
+			using (ColorTransform transform = ColorConversionFactory.CreatePageTransform(page, colorSpace))
+			{
+				transform.Transform(page);
+			}
+		}
+
+		/// <summary>
+		/// Rescales every channel to the given depths; the colour space stays.
+		/// </summary>
+		public static void ChangeChannelDepths(ImGearRasterPage page, int[] channelDepths)
+		{
+			Require(Verifier.IsPageValid(page) && channelDepths != null && channelDepths.Length == page.DIB.ChannelCount);
+			using (ColorTransform transform = ColorConversionFactory.CreatePageTransform(page, page.DIB.ColorSpace, channelDepths))
+			{
+				transform.Transform(page);
+			}
+		}
+
+		public static void Merge(ImGearRasterPage page, ImGearRasterPage pageToMerge, int left, int top, ImGearMergeModes mode)
+		{
+			Merge(page, pageToMerge, left, top, mode, new ImGearChannelRange(0, page == null ? 0 : page.DIB.ChannelCount));
+		}
+
+		/// <summary>
+		/// Combines pageToMerge, placed at left, top, into page by the merge mode, over the given
+		/// channels. Bilevel pages are merged run by run.
+		/// </summary>
+		public static void Merge(ImGearRasterPage page, ImGearRasterPage pageToMerge, int left, int top, ImGearMergeModes mode, ImGearChannelRange channels)
+		{
+			Require(Verifier.CanApplyMerge(page, pageToMerge));
+			RunLengthDib first = page.DIB as RunLengthDib;
+			RunLengthDib second = pageToMerge.DIB as RunLengthDib;
+			if (first != null && second != null)
+			{
+				page.InternalDIB = RasterMerger.Merge(first, new ImGearRectangle(left, top, second.Width, second.Height),
+					second, new ImGearRectangle(0, 0, second.Width, second.Height), mode);
+			}
+			else
+			{
+				Require(page.DIB is ArrayDIB && pageToMerge.DIB is ArrayDIB);
+				page.InternalDIB = PixelMerger.Merge((ArrayDIB)page.DIB, (ArrayDIB)pageToMerge.DIB, left, top, mode,
+					channels.Start, channels.Count, null);
+			}
+		}
+
+		/// <summary>
+		/// value * contrast + brightness on the given channels, then the gamma curve when gamma is
+		/// not 1.
+		/// </summary>
+		public static void AdjustContrast(ImGearRasterPage page, double contrast, double brightness, double gamma, ImGearContrastModes mode, ImGearChannelRange channels)
+		{
+			Require(Verifier.CanApplyAdjustContrast(page, mode));
+			page.InternalDIB = ContrastProcessor.ApplyContrastBrightness(page.DIB, mode, contrast, brightness, channels.Start, channels.Count, null, false);
+			if (gamma != 1.0)
+			{
+				page.InternalDIB = ContrastProcessor.ApplyGamma(page.DIB, mode, gamma, channels.Start, channels.Count, null, false);
+			}
+		}
+
+		/// <summary>
+		/// Composites alpha's page over page with its upper left corner at left, top, weighted by
+		/// its alpha channel.
+		/// </summary>
+		public static void BlendWithAlpha(ImGearRasterPage page, int left, int top, ImGearRasterPage alpha)
+		{
+			Require(Verifier.CanApplyBlendWithAlpha(page, alpha));
+			RasterOperations.CompositeRegion(page.DIB, alpha.DIB, left, top, new ImGearRectangle(0, 0, page.DIB.Width, page.DIB.Height));
+		}
+
+		/// <summary>
+		/// Blends pageToBlend over page at left, top; percent is its weight (0 to 100), page keeps
+		/// the rest. Only colour channels are blended.
+		/// </summary>
+		public static void Blend(ImGearRasterPage page, int left, int top, ImGearRasterPage pageToBlend, double percent)
+		{
+			Require(Verifier.CanApplyBlend(page, pageToBlend));
+			RasterOperations.BlendRegion(page.DIB, 100.0 - percent, pageToBlend.DIB, percent,
+				new ImGearRectangle(left, top, pageToBlend.DIB.Width, pageToBlend.DIB.Height),
+				0, page.DIB.ColorSpace.ColorChannelCount);
+		}
+
+		public static void InsertChannel(ImGearRasterPage page, int index, ImGearChannelRef channel)
+		{
+			page.InternalDIB = RasterOperations.InsertChannel(page.DIB, index, channel);
+		}
+
+		public static void UpdateChannelFrom(ImGearChannelRef destination, ImGearChannelRef source)
+		{
+			RasterOperations.CopyChannel(destination, source);
+		}
+
+		/// <summary>
+		/// Runs one row through the DICOM display LUT into destination; a LUT with fewer channels
+		/// than the row uses its last one for the rest.
+		/// </summary>
+		internal static void ApplyDICOMDisplayLut(ImGearArrayRef source, ImGearArrayRef destination, int width, int channelCount, ImGearMultichannelLUT lut)
+		{
+			Array input = source.Content;
+			Array output = destination.Content;
+			for (int pixel = 0; pixel < width; pixel++)
+			{
+				for (int channel = 0; channel < channelCount; channel++)
+				{
+					int position = pixel * channelCount + channel;
+					ImGearLUT channelLut = lut[Math.Min(channel, lut.ChannelCount - 1)];
+					int value = channelLut[ReadSample(input, source.Offset + position)];
+					WriteSample(output, destination.Offset + position, value);
+				}
+			}
+		}
+
+		private static int ReadSample(Array samples, int index)
+		{
+			if (samples is byte[])
+			{
+				return ((byte[])samples)[index];
+			}
+			if (samples is short[])
+			{
+				return ((short[])samples)[index];
+			}
+			return ((int[])samples)[index];
+		}
+
+		private static void WriteSample(Array samples, int index, int value)
+		{
+			if (samples is byte[])
+			{
+				((byte[])samples)[index] = unchecked((byte)value);
+			}
+			else if (samples is short[])
+			{
+				((short[])samples)[index] = unchecked((short)value);
+			}
+			else
+			{
+				((int[])samples)[index] = value;
+			}
+		}
+	}
+
+	/// <summary>
+	/// A run of channels: Count channels from Start.
+	/// </summary>
+	public struct ImGearChannelRange
+	{
+		public int Start;
+		public int Count;
+
+		public ImGearChannelRange(int start, int count)
+		{
+			Start = start;
+			Count = count;
+		}
+	}
+}

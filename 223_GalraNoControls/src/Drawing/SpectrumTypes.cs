@@ -1,0 +1,16 @@
+// GalraNo.Controls.Drawing: the gradient painter that GalraNo.Controls' panels and splitter use, the same class
+// that part 270 (log viewer) holds in its own namespace.
+namespace GalraNo.Controls.Drawing
+{
+    /// <summary>
+    /// Built-in blend shapes for DrawGradient. Custom tells it to use the user's own arrays.
+    /// </summary>
+    public enum SpectrumTypes
+    {
+        Linear = 0,
+        Centered,
+        CenterReverse,
+        CenterWide,
+        Custom
+    }
+}

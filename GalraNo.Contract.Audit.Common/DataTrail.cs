@@ -1,0 +1,32 @@
+namespace GalraNo.Contract.Audit.Common
+{
+    /// <summary>
+    /// One changed (or recorded) value of an audit event: where it lives (table or screen), the field,
+    /// its old and new value, and a description. Any of them may be null.
+    /// </summary>
+    public class DataTrail
+    {
+        public DataTrail()
+        {
+        }
+
+        public DataTrail(string location, string field, string oldValue, string newValue, string description)
+        {
+            Location = location;
+            Field = field;
+            OldValue = oldValue;
+            NewValue = newValue;
+            Description = description;
+        }
+
+        public string Location { get; set; }
+
+        public string Field { get; set; }
+
+        public string OldValue { get; set; }
+
+        public string NewValue { get; set; }
+
+        public string Description { get; set; }
+    }
+}

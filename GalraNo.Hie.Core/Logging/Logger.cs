@@ -1,0 +1,11 @@
+namespace GalraNo.Hie.Core.Logging
+{
+    /// <summary>The HIE libraries' logger: writes through GalraNo.Core's Logger.</summary>
+    public static class Logger
+    {
+        public static void Trace(string message) { GalraNo.Core.Logging.Logger.Trace(message); }
+        public static void Info(string message) { GalraNo.Core.Logging.Logger.Info(message); }
+        public static void Warning(string message) { GalraNo.Core.Logging.Logger.Warning(message); }
+        public static void Error(string message) { GalraNo.Core.Logging.Logger.Error(message); }
+    }
+}

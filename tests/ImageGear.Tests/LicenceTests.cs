@@ -1,0 +1,28 @@
+using ImageGear.Core;
+using ImageGear.Display;
+using Xunit;
+
+namespace ImageGear.Tests
+{
+    public class LicenceTests
+    {
+        // Every page is created through the core licence check: without a solution name, and with
+        // one but no licence key on the machine, the library refuses.
+        [Fact]
+        public void PagesAndDisplaysAreRefusedWithoutALicence()
+        {
+            var noName = Assert.Throws<ImGearException>(() =>
+                new ImGearRasterPage(2, 2, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), new[] { 8, 8, 8 }, true));
+            Assert.Equal(ImGearErrorCodes.NOT_LICENSED, noName.ErrorCode);
+
+            ImGearLicense.SetSolutionName("Tests");
+            var noKey = Assert.Throws<ImGearException>(() =>
+                new ImGearRasterPage(2, 2, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), new[] { 8, 8, 8 }, true));
+            Assert.Equal(ImGearErrorCodes.NOT_LICENSED, noKey.ErrorCode);
+
+            // The page display checks the same licence when it is set up.
+            var display = Assert.Throws<ImGearException>(() => new ImGearPageDisplay());
+            Assert.Equal(ImGearErrorCodes.NOT_LICENSED, display.ErrorCode);
+        }
+    }
+}
