@@ -12,7 +12,7 @@ namespace FXRTX50GLib
 	[TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable)]
 	[Guid("479F4824-E7F1-11D0-901E-0020AF7543C2")]
 	[InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-	public interface _DFxrtx50g
+	public partial interface _DFxrtx50g
 	{
 		/// <summary>
 		/// Negative DispIds are the standard OLE stock members, so hosts recognise Refresh, hWnd

@@ -305,7 +305,7 @@ namespace BIOAUTHLib
     [Guid("7BB4E453-24BC-47D0-B527-638DCA4CE47F")]
     [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable)]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface _DBioAuth
+    public partial interface _DBioAuth
     {
         [DispId(2)]
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]

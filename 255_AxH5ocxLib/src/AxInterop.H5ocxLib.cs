@@ -23,106 +23,106 @@ namespace AxH5ocxLib {
         private System.Windows.Forms.AxHost.ConnectionPointCookie cookie;
 
         /// <summary>
-        /// Each field below stores the delegate list for one editor event. The key and mouse events
-        /// have separate HEM-prefixed fields, and a few events use plain EventHandler.
+        /// Each field below stores the delegate list for one editor event, under the name that its
+        /// RaiseOn method and event accessors use; a few events use plain EventHandler.
         /// </summary>
-        private _DHighEditEvents_HScrollEventHandler HScrollEvent;
+        private _DHighEditEvents_HScrollEventHandler a;
         
-        private _DHighEditEvents_VScrollEventHandler VScrollEvent;
+        private _DHighEditEvents_VScrollEventHandler b;
         
-        private _DHighEditEvents_QueryCloseChildEventHandler QueryCloseChildEvent;
+        private _DHighEditEvents_QueryCloseChildEventHandler c;
         
-        private _DHighEditEvents_DisplayFlagsEventHandler DisplayFlagsEvent;
+        private _DHighEditEvents_DisplayFlagsEventHandler d;
         
-        private _DHighEditEvents_FieldModifyEventHandler FieldModifyEvent;
+        private _DHighEditEvents_FieldModifyEventHandler f;
         
-        private _DHighEditEvents_CharEventHandler CharEvent;
+        private _DHighEditEvents_CharEventHandler g;
         
-        private _DHighEditEvents_HEMKeyDownEventHandler HEMKeyDownEvent;
+        private _DHighEditEvents_HEMKeyDownEventHandler h;
         
-        private _DHighEditEvents_HEMSysKeyDownEventHandler HEMSysKeyDownEvent;
+        private _DHighEditEvents_HEMSysKeyDownEventHandler i;
         
-        private _DHighEditEvents_HEMSysKeyUpEventHandler HEMSysKeyUpEvent;
+        private _DHighEditEvents_HEMSysKeyUpEventHandler j;
         
-        private System.EventHandler keyDownEvent;
+        private System.EventHandler k;
 
-        private System.EventHandler keyUpEvent;
+        private System.EventHandler l;
 
-        private _DHighEditEvents_ButtonDownEventHandler ButtonDownEvent;
+        private _DHighEditEvents_ButtonDownEventHandler m;
         
-        private _DHighEditEvents_HEMMouseMoveEventHandler HEMMouseMoveEvent;
+        private _DHighEditEvents_HEMMouseMoveEventHandler n;
         
-        private _DHighEditEvents_ButtonUpEventHandler ButtonUpEvent;
+        private _DHighEditEvents_ButtonUpEventHandler o;
         
-        private _DHighEditEvents_HEMKeyUpEventHandler HEMKeyUpEvent;
+        private _DHighEditEvents_HEMKeyUpEventHandler p;
         
-        private _DHighEditEvents_PrintFootEventHandler PrintFootEvent;
+        private _DHighEditEvents_PrintFootEventHandler q;
         
-        private _DHighEditEvents_PrintHeadEventHandler PrintHeadEvent;
+        private _DHighEditEvents_PrintHeadEventHandler r;
         
-        private _DHighEditEvents_HyperLinkClickedEventHandler HyperLinkClickedEvent;
+        private _DHighEditEvents_HyperLinkClickedEventHandler s;
         
-        private _DHighEditEvents_MenuBarCommandEventHandler MenuBarCommandEvent;
+        private _DHighEditEvents_MenuBarCommandEventHandler t;
         
-        private _DHighEditEvents_InitPageEventHandler InitPageEvent;
+        private _DHighEditEvents_InitPageEventHandler u;
         
-        private System.EventHandler ChangingEvent;
+        private System.EventHandler v;
 
-        private _DHighEditEvents_AlignEventHandler AlignEvent;
+        private _DHighEditEvents_AlignEventHandler w;
         
-        private _DHighEditEvents_SpacingEventHandler SpacingEvent;
+        private _DHighEditEvents_SpacingEventHandler x;
         
-        private _DHighEditEvents_StyleEventHandler StyleEvent;
+        private _DHighEditEvents_StyleEventHandler y;
         
-        private _DHighEditEvents_ErrorBlockMarkEventHandler ErrorBlockMarkEvent;
+        private _DHighEditEvents_ErrorBlockMarkEventHandler z;
         
-        private _DHighEditEvents_ErrorFontEventHandler ErrorFontEvent;
+        private _DHighEditEvents_ErrorFontEventHandler aa;
         
-        private _DHighEditEvents_ErrorHEFileEventHandler ErrorHEFileEvent;
+        private _DHighEditEvents_ErrorHEFileEventHandler ab;
         
-        private _DHighEditEvents_ErrorLoadEventHandler ErrorLoadEvent;
+        private _DHighEditEvents_ErrorLoadEventHandler ac;
         
-        private _DHighEditEvents_ErrorMemoryEventHandler ErrorMemoryEvent;
+        private _DHighEditEvents_ErrorMemoryEventHandler ad;
         
-        private _DHighEditEvents_ErrorPrinterEventHandler ErrorPrinterEvent;
+        private _DHighEditEvents_ErrorPrinterEventHandler ae;
         
-        private _DHighEditEvents_ErrorRTFFileEventHandler ErrorRTFFileEvent;
+        private _DHighEditEvents_ErrorRTFFileEventHandler af;
         
-        private _DHighEditEvents_ErrorSaveEventHandler ErrorSaveEvent;
+        private _DHighEditEvents_ErrorSaveEventHandler ag;
         
-        private _DHighEditEvents_ErrorStartEventHandler ErrorStartEvent;
+        private _DHighEditEvents_ErrorStartEventHandler ah;
         
-        private _DHighEditEvents_ErrorTmpCloseEventHandler ErrorTmpCloseEvent;
+        private _DHighEditEvents_ErrorTmpCloseEventHandler ai;
         
-        private _DHighEditEvents_ErrorTmpOpenEventHandler ErrorTmpOpenEvent;
+        private _DHighEditEvents_ErrorTmpOpenEventHandler aj;
         
-        private _DHighEditEvents_ErrorSearchEventHandler ErrorSearchEvent;
+        private _DHighEditEvents_ErrorSearchEventHandler ak;
         
-        private _DHighEditEvents_ErrorNotFoundEventHandler ErrorNotFoundEvent;
+        private _DHighEditEvents_ErrorNotFoundEventHandler al;
         
-        private _DHighEditEvents_ErrorTmpSpaceEventHandler ErrorTmpSpaceEvent;
+        private _DHighEditEvents_ErrorTmpSpaceEventHandler am;
         
-        private _DHighEditEvents_ErrorWriteAccessEventHandler ErrorWriteAccessEvent;
+        private _DHighEditEvents_ErrorWriteAccessEventHandler an;
         
-        private _DHighEditEvents_LowMemoryEventHandler LowMemoryEvent;
+        private _DHighEditEvents_LowMemoryEventHandler ao;
         
-        private _DHighEditEvents_WrongFileVersionEventHandler WrongFileVersionEvent;
+        private _DHighEditEvents_WrongFileVersionEventHandler ap;
         
-        private System.EventHandler ChangedEvent;
+        private System.EventHandler aq;
         
-        private System.EventHandler SelectionChangedEvent;
+        private System.EventHandler ar;
         
-        private _DHighEditEvents_FieldInsertEventHandler FieldInsertEvent;
+        private _DHighEditEvents_FieldInsertEventHandler at;
         
-        private _DHighEditEvents_FontEventHandler FontEvent;
+        private _DHighEditEvents_FontEventHandler au;
         
-        private _DHighEditEvents_FontSizeEventHandler FontSizeEvent;
+        private _DHighEditEvents_FontSizeEventHandler av;
         
-        private _DHighEditEvents_FileExistsEventHandler FileExistsEvent;
+        private _DHighEditEvents_FileExistsEventHandler aw;
 
-        private _DHighEditEvents_FieldSelectEventHandler FieldSelectEvent;
+        private _DHighEditEvents_FieldSelectEventHandler ax;
 
-        private _DHighEditEvents_FieldEndEventHandler FieldEndEvent;
+        private _DHighEditEvents_FieldEndEventHandler ay;
 
         /// <summary>
         /// The CLSID passed to the base must match the Clsid attribute on the class. The base uses

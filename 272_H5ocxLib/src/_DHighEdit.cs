@@ -12,7 +12,7 @@ namespace H5ocxLib
     /// calls reach the wrong member or fail.
     /// </summary>
     [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("EB61B860-1873-11D0-99B4-00550076453D")]
-    public interface _DHighEdit
+    public partial interface _DHighEdit
     {
         /// <summary>
         /// Every member is marked PreserveSig, so the declared return type is the member's own

@@ -1,0 +1,16 @@
+// enumBorderStyle of the control family, as the shape control's type library (257) declares it; the AxHost wrapper (224) types its properties with it.
+namespace FXRTX50GLib
+{
+    /// <summary>
+    /// STYLE_Transparent is 0, so a default-initialized value draws no border line.
+    /// </summary>
+    public enum enumBorderStyle
+    {
+        STYLE_Transparent,
+        STYLE_Solid,
+        STYLE_Dash,
+        STYLE_Dot,
+        STYLE_DashDot,
+        STYLE_DashDotDot
+    }
+}
