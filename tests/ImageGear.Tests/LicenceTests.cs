@@ -1,3 +1,5 @@
+using System;
+using System.Threading;
 using ImageGear.Core;
 using ImageGear.Display;
 using Xunit;
@@ -23,6 +25,26 @@ namespace ImageGear.Tests
             // The page display checks the same licence when it is set up.
             var display = Assert.Throws<ImGearException>(() => new ImGearPageDisplay());
             Assert.Equal(ImGearErrorCodes.NOT_LICENSED, display.ErrorCode);
+        }
+
+        // A refusal must not leave the licence lock held: after a thread that was refused has
+        // ended, a check on another thread is refused the same way, not failed on a dead lock.
+        [Fact]
+        public void ARefusalOnOneThreadLeavesLaterChecksRefusingOnOthers()
+        {
+            for (int i = 0; i < 2; i++)
+            {
+                Exception caught = null;
+                var thread = new Thread(() =>
+                {
+                    try { new ImGearRasterPage(1, 1, new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), new[] { 8 }, true); }
+                    catch (Exception e) { caught = e; }
+                });
+                thread.Start();
+                Assert.True(thread.Join(10000));
+                var refused = Assert.IsType<ImGearException>(caught);
+                Assert.Equal(ImGearErrorCodes.NOT_LICENSED, refused.ErrorCode);
+            }
         }
     }
 }

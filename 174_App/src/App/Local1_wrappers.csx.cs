@@ -1,3 +1,4 @@
+using App.Metadata;
 using ImageGear.Core;
 using BagOperations;
 using System;
@@ -6,17 +7,17 @@ namespace App
 {
   namespace Imaging
   {
-    internal class DistortionFilterBase : RegionFilterBase
+    internal class DistortionFilterBase : ColorConversion.ChannelStatistics
     {
       protected ImGearPoint Center;
       protected int Radius;
-      protected DibSource Source;
-      protected DibSource Destination;
+      protected ArrayDIB Source;
+      protected ArrayDIB Destination;
       protected double[] Weights;
       protected bool Interpolate;
       protected ImGearPixel FillColor;
       
-      public DistortionFilterBase(DibSource srcdib,ImGearPoint center,int radius,
+      public DistortionFilterBase(ArrayDIB srcdib,ImGearPoint center,int radius,
         bool bInterpolate,ImGearPixel pixel,int nChannel,int count,
         IImGearRectangle rect)
         : base(srcdib,nChannel,count,rect)
@@ -27,8 +28,8 @@ namespace App
         Interpolate=bInterpolate;
         // When the fill colour has fewer channels than requested, only that many channels are
         // processed, so FillColor is never indexed past its length.
-        if (pixel!=null && pixel.ChannelCount<=channelCount)
-          channelCount=pixel.ChannelCount;
+        if (pixel!=null && pixel.ChannelCount<=LastChannel)
+          LastChannel=pixel.ChannelCount-1;
         FillColor=pixel;
       }
 
@@ -62,25 +63,25 @@ namespace App
       {
         GetRange(out i0,out i1,out j0,out j1);
 
-        if(Center.Y+j0<m_Y)
-          j0=m_Y-Center.Y;
-        else if(Center.Y+j0>=m_Y+m_Height)
-          j0=m_Y+m_Height-Center.Y-1;
+        if(Center.Y+j0<Top)
+          j0=Top-Center.Y;
+        else if(Center.Y+j0>=Top+Height)
+          j0=Top+Height-Center.Y-1;
         
-        if(Center.Y+j1<m_Y)
-          j1=m_Y-Center.Y;
-        else if(Center.Y+j1>=m_Y+m_Height)
-          j1=m_Y+m_Height-Center.Y-1;
+        if(Center.Y+j1<Top)
+          j1=Top-Center.Y;
+        else if(Center.Y+j1>=Top+Height)
+          j1=Top+Height-Center.Y-1;
 
-        if(Center.X+i0<m_X)
-          i0=m_X-Center.X;
-        else if(Center.X+i0>=m_X+m_Width)
-          i0=m_X+m_Width-Center.X-1;
+        if(Center.X+i0<Left)
+          i0=Left-Center.X;
+        else if(Center.X+i0>=Left+Width)
+          i0=Left+Width-Center.X-1;
         
-        if(Center.X+i1<m_X)
-          i1=m_X-Center.X;
-        else if(Center.X+i1>=m_X+m_Width)
-          i1=m_X+m_Width-Center.X-1;
+        if(Center.X+i1<Left)
+          i1=Left-Center.X;
+        else if(Center.X+i1>=Left+Width)
+          i1=Left+Width-Center.X-1;
 
         if(i1 < i0 || j1 < j0)
           return(false);
@@ -118,7 +119,7 @@ namespace App
 
       private int GetDataIndex(int i, int j)
       {
-        return(Source.ScanOffset(j+Center.Y)+(i+Center.X)*sampleSize);
+        return(Source.ScanOffset(j+Center.Y)+(i+Center.X)*ChannelCount);
       }
 
       /// <summary>
@@ -175,7 +176,7 @@ namespace App
         int maxYCenter = Source.Height - Center.Y - 1;
 
         // Copy source data to temporary source area
-        Destination = new DibSource(paddedAreaWidth, paddedAreaHeight,
+        Destination = new ArrayDIB(paddedAreaWidth, paddedAreaHeight,
           Source.ColorSpace, Source.ChannelDepths, true);
 
         // With a fill color the temporary area gets an extra row and
@@ -211,13 +212,13 @@ namespace App
         int xs = 0;
         int ys = 0;
         int nsrcbwidth = Destination.ScanWidth();
-        int diff = channelCount - firstChannel;
+        int diff = LastChannel + 1 - FirstChannel;
         bool sign = Source.Signed;
 
         for (int j = j0; j <= j1; ++j)
         {
           int drow = GetDataIndex(i0, j);
-          for       (int i = i0; i <= i1; ++i, drow += sampleSize)
+          for       (int i = i0; i <= i1; ++i, drow += ChannelCount)
           {
             double r = GetDistance(i, j);
             if (r < Radius)
@@ -305,8 +306,8 @@ namespace App
 
                 int ofs1=ys*nsrcbwidth;
                 int ofs2=ys0*nsrcbwidth;
-                int ofsx1=xs*sampleSize;
-                int ofsx2=xs0*sampleSize;
+                int ofsx1=xs*ChannelCount;
+                int ofsx2=xs0*ChannelCount;
                 int ofsx11=ofs1+ofsx1;
                 int ofsx12=ofs1+ofsx2;
                 int ofsx21=ofs2+ofsx1;
@@ -349,7 +350,7 @@ namespace App
               }
               else
               {
-                int ofss=ys*nsrcbwidth+xs*sampleSize;
+                int ofss=ys*nsrcbwidth+xs*ChannelCount;
 
                 switch(nbpc)
                 {
@@ -377,7 +378,7 @@ namespace App
     {
       protected float Strength;
 
-      public ExponentialFalloffFilter(DibSource srcdib,ImGearPoint center,int radius,float strength,
+      public ExponentialFalloffFilter(ArrayDIB srcdib,ImGearPoint center,int radius,float strength,
         bool interpolate,ImGearPixel color,int nChannel,int count,IImGearRectangle rect)
         : base(srcdib,center,radius,interpolate,color,nChannel,count,rect)
       {
@@ -445,7 +446,7 @@ namespace App
         float strength,bool interpolate,ImGearPixel color,int channel,int count,
         IImGearRectangle rect)
       {
-        DibSource srcdib=(DibSource)im_dst;
+        ArrayDIB srcdib=(ArrayDIB)im_dst;
 
         ExponentialFalloffFilter oStrE=new ExponentialFalloffFilter(srcdib,center,radius,
           strength,interpolate,color,channel,count,rect);
@@ -463,7 +464,7 @@ namespace App
         bool interpolate,ImGearPixel color,int channel,int count,
         IImGearRectangle rect)
       {
-        DibSource srcdib=(DibSource)im_dst;
+        ArrayDIB srcdib=(ArrayDIB)im_dst;
 
         DistortionFilterBase oStrE=null;
         
@@ -480,7 +481,7 @@ namespace App
 
     internal class RippleFilter : DistortionFilterBase
     {
-      public RippleFilter(DibSource srcdib,ImGearPoint center,float amplitude,
+      public RippleFilter(ArrayDIB srcdib,ImGearPoint center,float amplitude,
         float frequency, float phase, float attenuation, bool interpolate,
           ImGearPixel color,int nChannel,int count,IImGearRectangle rect)
         : base(srcdib,center,0,interpolate,color,nChannel,count,rect)
@@ -488,14 +489,14 @@ namespace App
         // Radius becomes the distance from Center to the farthest corner of the rectangle, so the
         // whole rectangle is within reach. For example, a centre at one corner of a 30x40 area
         // gives sqrt(29*29+39*39) ≈ 48.6, which rounds to 49.
-        int i0=Center.X-m_X;
-        int j0=Center.Y-m_Y;
+        int i0=Center.X-Left;
+        int j0=Center.Y-Top;
         int d=i0*i0+j0*j0;
-        j0=Center.Y-(m_Y+m_Height-1);
+        j0=Center.Y-(Top+Height-1);
         int d1=i0*i0+j0*j0;
-        i0=Center.X-(m_X+m_Width-1);
+        i0=Center.X-(Left+Width-1);
         int d2=i0*i0+j0*j0;
-        j0=Center.Y-m_Y;
+        j0=Center.Y-Top;
         int d3=i0*i0+j0*j0;
 
         Radius=d;
@@ -547,7 +548,7 @@ namespace App
         float amplitude,float frequency,float phase,float attenuation,
         bool interpolate,ImGearPixel color,int channel,int count,IImGearRectangle rect)
       {
-        DibSource srcdib=(DibSource)im_dst;
+        ArrayDIB srcdib=(ArrayDIB)im_dst;
 
         DirectionalWaveFilter oStrE = null;
 
@@ -570,13 +571,13 @@ namespace App
       bool flag_a_is_equal_zero;
       double z_unit;
 
-      public DirectionalWaveFilter(DibSource srcdib,float angle,float amplitude,
+      public DirectionalWaveFilter(ArrayDIB srcdib,float angle,float amplitude,
         float frequency, float phase, float attenuation, bool interpolate,
         ImGearPixel color,int nChannel,int count,IImGearRectangle rect)
         : base(srcdib,new ImGearPoint(0,0),0,interpolate,color,nChannel,count,rect)
       {
-        int w = m_Width;
-        int h = m_Height;
+        int w = Width;
+        int h = Height;
         // The table covers the rectangle's diagonal, which is the largest distance any pixel can
         // have from the wave line.
         Radius=(int)(Math.Sqrt(w*w+h*h)+0.5);
@@ -666,7 +667,7 @@ namespace App
         ImGearPoint rot1,ImGearPoint rot2,ImGearPoint rot3,
         ImGearPixel color,int channel,int count,IImGearRectangle rect)
       {
-        DibSource srcdib=(DibSource)im_dst;
+        ArrayDIB srcdib=(ArrayDIB)im_dst;
 
         QuadrilateralWarpFilter oStrE=null;
 
@@ -683,13 +684,13 @@ namespace App
     /// Maps the whole source image onto the quadrilateral given by the four corners, writing to a
     /// new image. Pixels that fall outside the quadrilateral get the fill colour.
     /// </summary>
-    internal class QuadrilateralWarpFilter : RegionFilterBase
+    internal class QuadrilateralWarpFilter : ColorConversion.ChannelStatistics
     {
-      protected DibSource Source;
+      protected ArrayDIB Source;
       protected ImGearPoint FirstCorner,SecondCorner,ThirdCorner,FourthCorner;
       protected ImGearPixel FillColor;
 
-      public QuadrilateralWarpFilter(DibSource srcdib,ImGearPoint point0,ImGearPoint point1,
+      public QuadrilateralWarpFilter(ArrayDIB srcdib,ImGearPoint point0,ImGearPoint point1,
         ImGearPoint point2,ImGearPoint point3,
         ImGearPixel color,int nChannel,int count,IImGearRectangle rect)
         : base(srcdib,nChannel,count,rect)
@@ -699,8 +700,8 @@ namespace App
         SecondCorner=point1;
         ThirdCorner=point2;
         FourthCorner=point3;
-        if (color != null && color.ChannelCount <= channelCount)
-          channelCount = color.ChannelCount;
+        if (color != null && color.ChannelCount <= LastChannel)
+          LastChannel = color.ChannelCount - 1;
         FillColor=color;
       }
 
@@ -709,14 +710,14 @@ namespace App
       /// comes from the quadratic d0*w1² + b*w1 + c1 = 0, and z (horizontal, 0..1) is then found
       /// from w1. The source sample is the nearest pixel at (z*(w-1), w1*(h-1)).
       /// </summary>
-      public DibSource Render()
+      public ArrayDIB Render()
       {
         int w=Source.Width;
         int h=Source.Height;
 
-        DibSource im_dst=null;
+        ArrayDIB im_dst=null;
 
-        im_dst=new DibSource(w,h,Source.ColorSpace,Source.ChannelDepths,true);
+        im_dst=new ArrayDIB(w,h,Source.ColorSpace,Source.ChannelDepths,true);
 
         ImGearDIB.Copy(im_dst,Source);
 
@@ -760,10 +761,10 @@ namespace App
         int d0=ey*u-ex*v;
         int d1=ey*xc-ex*yc;
 
-        int[] c=new int[sampleSize];
+        int[] c=new int[ChannelCount];
         // FillColor is indexed for every channel, so this filter requires a non-null fill colour
-        // that has at least sampleSize channels.
-        for(k=0;k<sampleSize;++k)
+        // that has at least ChannelCount channels.
+        for(k=0;k<ChannelCount;++k)
           c[k]=FillColor[k];
 
         for(j=0;j<h;++j)
@@ -812,20 +813,20 @@ namespace App
               {
                 int xs=(int)((w-1)*z+0.5);
                 int ys=(int)((h-1)*w1+0.5);
-                int ofss=Source.ScanOffset(ys)+xs*sampleSize;
+                int ofss=Source.ScanOffset(ys)+xs*ChannelCount;
                 
                 switch(bitsPerChannel)
                 {
                   case 8:
-                    for(k=0;k<sampleSize;++k)
+                    for(k=0;k<ChannelCount;++k)
                       dst_b[dstrow++]=src_b[ofss++];
                     break;
                   case 16:
-                    for(k=0;k<sampleSize;++k)
+                    for(k=0;k<ChannelCount;++k)
                       dst_s[dstrow++]=src_s[ofss++];
                     break;
                   case 32:
-                    for(k=0;k<sampleSize;++k)
+                    for(k=0;k<ChannelCount;++k)
                       dst_i[dstrow++]=src_i[ofss++];
                     break;
                 }
@@ -841,15 +842,15 @@ namespace App
               switch(bitsPerChannel)
               {
                 case 8:
-                  for(k=0;k<sampleSize;++k)
+                  for(k=0;k<ChannelCount;++k)
                     dst_b[dstrow++]=(byte)(c[k]);
                   break;
                 case 16:
-                  for(k=0;k<sampleSize;++k)
+                  for(k=0;k<ChannelCount;++k)
                     dst_s[dstrow++]=(short)(c[k]);
                   break;
                 case 32:
-                  for(k=0;k<sampleSize;++k)
+                  for(k=0;k<ChannelCount;++k)
                     dst_i[dstrow++]=c[k];
                   break;
               }
@@ -862,7 +863,7 @@ namespace App
 
     internal class RadialWaveFilter : DistortionFilterBase
     {
-      public RadialWaveFilter(DibSource srcdib,ImGearPoint center,int radius,
+      public RadialWaveFilter(ArrayDIB srcdib,ImGearPoint center,int radius,
         int height,bool interpolate,ImGearPixel color,int nChannel,int count,IImGearRectangle rect)
         : base(srcdib,center,radius,interpolate,color,nChannel,count,rect)
       {
@@ -934,7 +935,7 @@ namespace App
         int height, bool interpolate, ImGearPixel color, int channel, int count,
         IImGearRectangle rect)
       {
-        DibSource srcdib=(DibSource)im_dst;
+        ArrayDIB srcdib=(ArrayDIB)im_dst;
 
         RadialWaveFilter oStrE=null;
 
@@ -952,7 +953,7 @@ namespace App
     {
       protected double RadiusX, RadiusY;
 
-      public EllipticalLensFilter(DibSource srcdib,ImGearPoint center,float height,
+      public EllipticalLensFilter(ArrayDIB srcdib,ImGearPoint center,float height,
         int radiusX,int radiusY,bool interpolate,ImGearPixel color,int nChannel,int count,
         IImGearRectangle rect)
         : base(srcdib,center,0,interpolate,color,nChannel,count,rect)
@@ -1048,7 +1049,7 @@ namespace App
         int radiusX, int radiusY, bool interpolate, ImGearPixel color, int nChannel, int count,
         IImGearRectangle rect)
       {
-        DibSource srcdib=(DibSource)im_dst;
+        ArrayDIB srcdib=(ArrayDIB)im_dst;
 
         EllipticalLensFilter oStrE=null;
 

@@ -1,3 +1,4 @@
+using App.Metadata;
 using ImageGear.Core;
 using BagOperations;
 using System;
@@ -10,7 +11,7 @@ namespace App
     {
       protected bool Horizontal;
 
-      public AxisWaveFilter(DibSource srcdib,int position, int radius,
+      public AxisWaveFilter(ArrayDIB srcdib,int position, int radius,
         int height,bool horizontal, bool interpolate,ImGearPixel pixel, int nChannel, int count,
         IImGearRectangle rect)
         : base(srcdib,new ImGearPoint(0,0),radius,interpolate,pixel,nChannel,count,rect)
@@ -101,7 +102,7 @@ namespace App
         if(Horizontal)
         {
           xstart= 0;
-          xend= m_Width - 1;
+          xend= Width - 1;
           ystart= -Radius + 1;
           yend= Radius - 1;
         }
@@ -110,7 +111,7 @@ namespace App
           xstart= -Radius + 1;
           xend= Radius - 1;
           ystart= 0;
-          yend= m_Height - 1;
+          yend= Height - 1;
         }
       }
     }
@@ -121,7 +122,7 @@ namespace App
         int height, bool horizontal, bool interpolate, ImGearPixel color, int channel, int count,
         IImGearRectangle rect)
       {
-        DibSource srcdib=(DibSource)im_dst;
+        ArrayDIB srcdib=(ArrayDIB)im_dst;
 
         AxisWaveFilter oStrE=null;
 

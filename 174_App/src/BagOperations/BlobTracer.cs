@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 using ImageGear.Processing.ImageClean;
@@ -22,7 +23,7 @@ namespace BagOperations
 		//***********************************************************************
 		// finds connections between connection structures
 		//***********************************************************************
-		internal static bool Trace(BinaryBitmap src, PointerArrayPair pConnFrame)
+		internal static bool Trace(RunLengthDib src, PointerArrayPair pConnFrame)
         {
             int i, j, k, l, w, h, y, start, xx0, xx1, xx00, xx11, border;
             AT_PTRARRAY c0 = new AT_PTRARRAY();
@@ -198,7 +199,7 @@ namespace BagOperations
         //***********************************************************************
         // fills the bag with the runs of the given scan line of the source image
         //***********************************************************************
-        internal static bool FillRow(ref AT_BAG pbg, BinaryBitmap pDIB, int i)
+        internal static bool FillRow(ref AT_BAG pbg, RunLengthDib pDIB, int i)
         {
             int pset;               // next value to read from the scan line
             int h;                  // height of input image in pixels
@@ -230,7 +231,7 @@ namespace BagOperations
         //***********************************************************************
         // collects runs of the source image that overlap between scan lines
         //***********************************************************************
-        internal static bool ScanRegion(BinaryBitmap pDIB, ref AT_BAG prun, bool bHorizontal, int nBlurThick, int skipc)
+        internal static bool ScanRegion(RunLengthDib pDIB, ref AT_BAG prun, bool bHorizontal, int nBlurThick, int skipc)
         {
             int x, k, ii, y, w, h, count, start, run_length, x0, x1, left, right, xright, xx, xx0, xx1;
             bool fAdded, gotRun;
@@ -331,7 +332,7 @@ namespace BagOperations
         //***********************************************************************
         // returns runs from an image
         //***********************************************************************
-        internal static bool TraceBorders(BinaryBitmap pDIB, ref AT_PTRARRAY pprun, int iS, int iE, int iStep, int nForceRun, int nBlurThick, int nBorderSide, ImGearICBorderOptions borderOptions, bool isBorderRemover)
+        internal static bool TraceBorders(RunLengthDib pDIB, ref AT_PTRARRAY pprun, int iS, int iE, int iStep, int nForceRun, int nBlurThick, int nBorderSide, ImGearICBorderOptions borderOptions, bool isBorderRemover)
         {
             int i, j, k, ii, jj, w, count, startIndex, run_length, oldIndex, x0, x1, left, right, xright, xx0, xx1;
             bool bRes = true;

@@ -1,3 +1,4 @@
+using App.Metadata;
 using App.Imaging;
 using ImageGear.Core;
 using ImageGear.Processing;
@@ -8,7 +9,7 @@ namespace BagOperations
 {
     /// <summary>
     /// Static helpers that clean binary page images. Every operation here reads and writes the
-    /// page's bitmap as rows of runs, so pages whose DIB is not a BinaryBitmap are left unchanged.
+    /// page's bitmap as rows of runs, so pages whose DIB is not a RunLengthDib are left unchanged.
     /// </summary>
     internal sealed class ImageCleaner
     {
@@ -105,7 +106,7 @@ namespace BagOperations
 
         /// <summary>
         /// A null option set is replaced by the defaults, so callers may pass null. Pages that are
-        /// not BinaryBitmap are returned unchanged.
+        /// not RunLengthDib are returned unchanged.
         /// </summary>
         public static void RemovePunchHolesFromPage(ImGearPage im, ImGearICPunchHoleOptions option)
         {
@@ -121,15 +122,15 @@ namespace BagOperations
                 pOption = CreatePunchHoleOptions();
             }
 
-            if (DIBImage is BinaryBitmap)
+            if (DIBImage is RunLengthDib)
             {
-                BinaryBitmap myDIBImage = (BinaryBitmap)DIBImage;
+                RunLengthDib myDIBImage = (RunLengthDib)DIBImage;
                 RemovePunchHolesFromBitmap(myDIBImage, pOption);
             }
         }
 
         /// <summary>
-        /// A null option set is replaced by the defaults. Only BinaryBitmap pages are processed.
+        /// A null option set is replaced by the defaults. Only RunLengthDib pages are processed.
         /// </summary>
         public static void RemoveDotLinesFromPage(ImGearPage im, ImGearICDotLineOptions option)
         {
@@ -145,15 +146,15 @@ namespace BagOperations
                 pOption = CreateDotLineOptions();
             }
 
-            if (DIBImage is BinaryBitmap)
+            if (DIBImage is RunLengthDib)
             {
-                BinaryBitmap myDIBImage = (BinaryBitmap)DIBImage;
+                RunLengthDib myDIBImage = (RunLengthDib)DIBImage;
                 RemoveDotLinesFromBitmap(myDIBImage, pOption);
             }
         }
 
         /// <summary>
-        /// A null option set is replaced by the defaults. Only BinaryBitmap pages are processed.
+        /// A null option set is replaced by the defaults. Only RunLengthDib pages are processed.
         /// </summary>
         public static void RemoveLinesFromPage(ImGearPage im, ImGearICLineOptions option)
         {
@@ -169,15 +170,15 @@ namespace BagOperations
                 pOption = CreateLineOptions();
             }
 
-            if (DIBImage is BinaryBitmap)
+            if (DIBImage is RunLengthDib)
             {
-                BinaryBitmap myDIBImage = (BinaryBitmap)DIBImage;
+                RunLengthDib myDIBImage = (RunLengthDib)DIBImage;
                 RemoveLinesFromBitmap(myDIBImage, pOption);
             }
         }
 
         // Remove Lines
-        public static void RemoveLinesFromBitmap(BinaryBitmap Image, ImGearICLineOptions option)
+        public static void RemoveLinesFromBitmap(RunLengthDib Image, ImGearICLineOptions option)
         {
             PointerArrayPair param = new PointerArrayPair();
             BagHelpers.ResetPair(param);
@@ -192,7 +193,7 @@ namespace BagOperations
         }
 
         // Paints over the rows of every pattern that is marked for cleaning.
-        private static void EraseMarkedLines(ref PointerArrayPair param, BinaryBitmap Image, ImGearICLineOptions option)
+        private static void EraseMarkedLines(ref PointerArrayPair param, RunLengthDib Image, ImGearICLineOptions option)
         {
             int hh;
             int i;
@@ -301,7 +302,7 @@ namespace BagOperations
         }
 
         // Determines the lines and marks the patterns to clean.
-        private static void ClassifyLines(ref PointerArrayPair param, BinaryBitmap Image, ImGearICLineOptions option)
+        private static void ClassifyLines(ref PointerArrayPair param, RunLengthDib Image, ImGearICLineOptions option)
         {
             int k;
 
@@ -493,7 +494,7 @@ namespace BagOperations
         }
 
         //---------------------------------------------------------------------------
-        public static void RemoveDotLinesFromBitmap(BinaryBitmap Image, ImGearICDotLineOptions option)
+        public static void RemoveDotLinesFromBitmap(RunLengthDib Image, ImGearICDotLineOptions option)
         {
             AT_BAG bg;
             bg = new AT_BAG();
@@ -513,7 +514,7 @@ namespace BagOperations
         }
 
         //---------------------------------------------------------------------------
-        public static void RemovePunchHolesFromBitmap(BinaryBitmap Image, ImGearICPunchHoleOptions option)
+        public static void RemovePunchHolesFromBitmap(RunLengthDib Image, ImGearICPunchHoleOptions option)
         {
             // Blocks are collected once, then filtered by size and aspect. Only the survivors are
             // tested for roundness and filled.
@@ -552,7 +553,7 @@ namespace BagOperations
         }
         //---------------------------------------------------------------------------
         // Horizontal and Vertical
-        private static void FindDotLines(ref AT_BAG baseBag, BinaryBitmap Image, ImGearICDotLineOptions option)
+        private static void FindDotLines(ref AT_BAG baseBag, RunLengthDib Image, ImGearICDotLineOptions option)
         {
             // The angle is that of the line's normal. A horizontal row of dots has a normal near
             // 90 degrees, so 80 to 100 is searched. A vertical row has a normal near 0, so -10 to
@@ -583,7 +584,7 @@ namespace BagOperations
         // Hough transform over the block centers; blocks on a found line are marked.
         private static void HoughDotLines(
             ref AT_BAG baseBag,
-            BinaryBitmap Image,
+            RunLengthDib Image,
             ImGearICDotLineOptions Options,
            double dDegreeFrom,
            double dDegreeTo,
@@ -769,7 +770,7 @@ namespace BagOperations
         /// to -1. dwBagSize becomes the count of kept blocks. CenterY is reused to hold the tallest
         /// kept height, which sizes the row masks in FillDots.
         /// </summary>
-        private static void FilterDotsBySize(ref AT_BAG baseBag, BinaryBitmap Image, ImGearICDotLineOptions option)
+        private static void FilterDotsBySize(ref AT_BAG baseBag, RunLengthDib Image, ImGearICDotLineOptions option)
         {
             int dwsize;
             int nMaxWidthPixel, nMinWidthPixel, nMaxHeightPixel, nMinHeightPixel;
@@ -839,7 +840,7 @@ namespace BagOperations
         /// lie between MinAspect and MaxAspect. For example, 30 x 20 gives 1.5. CenterY again holds
         /// the tallest kept height.
         /// </summary>
-        private static void FilterPunchHoles(BinaryBitmap Image, ref AT_BAG baseBag, int Width, int Height, ImGearICPunchHoleOptions option)
+        private static void FilterPunchHoles(RunLengthDib Image, ref AT_BAG baseBag, int Width, int Height, ImGearICPunchHoleOptions option)
         {
             // for rescale resolution info .
             int resX, resY;
@@ -905,7 +906,7 @@ namespace BagOperations
         }
 
         // Fills the round blocks that lie on a found dot line.
-        private static void FillDots(ref AT_BAG baseBag, BinaryBitmap Image, ImGearICDotLineOptions option)
+        private static void FillDots(ref AT_BAG baseBag, RunLengthDib Image, ImGearICDotLineOptions option)
         {
             int num;
 
@@ -1030,7 +1031,7 @@ namespace BagOperations
         }
 
         // Sets the pixels of a rectangle to the given color.
-        private static void FillRect(BinaryBitmap Image, ImGearRectangle mRect, byte nColor)
+        private static void FillRect(RunLengthDib Image, ImGearRectangle mRect, byte nColor)
         {
             int lowj, locali;
 
@@ -1110,7 +1111,7 @@ namespace BagOperations
         }
 
         // Fills the round blocks that were kept as punch holes.
-        private static void FillPunchHoles(ref AT_BAG baseBag, BinaryBitmap Image, ImGearICPunchHoleOptions option)
+        private static void FillPunchHoles(ref AT_BAG baseBag, RunLengthDib Image, ImGearICPunchHoleOptions option)
         {
             int n;
 
@@ -1253,13 +1254,13 @@ namespace BagOperations
         // Crops the page to the inked area with a margin of two pixels.
         public static void CropToInkBounds(ImGearPage page)
         {
-            // Only BinaryBitmap pages are cropped. The page's bitmap is replaced by the cropped
+            // Only RunLengthDib pages are cropped. The page's bitmap is replaced by the cropped
             // copy.
             ImGearDIB DIBImage = page.DIB;
 
-            if (DIBImage is BinaryBitmap)
+            if (DIBImage is RunLengthDib)
             {
-                BinaryBitmap Image = (BinaryBitmap)DIBImage;
+                RunLengthDib Image = (RunLengthDib)DIBImage;
                 int width = Image.Width;
                 int height = Image.Height;
                 int row;
@@ -1329,7 +1330,7 @@ namespace BagOperations
                 else
                     bounds.Right = width - 1;
 
-                Image = (BinaryBitmap)ImageCropper.a(Image, bounds.Left, bounds.Top, bounds.Width, bounds.Height);
+                Image = (RunLengthDib)ImageCropper.a(Image, bounds.Left, bounds.Top, bounds.Width, bounds.Height);
                 page.a(Image);
             }
         }
@@ -1338,9 +1339,9 @@ namespace BagOperations
         private static void InvertIfDark(ImGearPage im, int iHofset)
         {
             ImGearDIB DIBImage = im.DIB;
-            if (DIBImage is BinaryBitmap)
+            if (DIBImage is RunLengthDib)
             {
-                BinaryBitmap myDIBImage = (BinaryBitmap)DIBImage;
+                RunLengthDib myDIBImage = (RunLengthDib)DIBImage;
                 int dWidth = myDIBImage.Width;
                 int dHeight = myDIBImage.Height;
                 bool ByteBool = false;
@@ -1360,7 +1361,7 @@ namespace BagOperations
                 if (ByteBool == true)
                 {
                     ImGearRectangle invert = new ImGearRectangle(0, 0, dWidth, dHeight);
-                    myDIBImage = (BinaryBitmap)ImageRegion.a(myDIBImage, ImGearContrastModes.PALETTE, invert);
+                    myDIBImage = (RunLengthDib)ImageRegion.a(myDIBImage, ImGearContrastModes.PALETTE, invert);
                     // The inverted bitmap is set back on the page, since the contrast call returns
                     // its own bitmap.
                     im.a(myDIBImage);
@@ -1370,7 +1371,7 @@ namespace BagOperations
         }
         //---------------------------------------------------------------------------
 
-        private static int CountRunPixels(BinaryBitmap cv)
+        private static int CountRunPixels(RunLengthDib cv)
         {
             int Height;
             int Total = 0;
@@ -1386,7 +1387,7 @@ namespace BagOperations
         }
 
         //---------------------------------------------------------------------------
-        private static int CountRunPixels(BinaryBitmap cv, int lin)
+        private static int CountRunPixels(RunLengthDib cv, int lin)
         {
             int Rumbs;
             int i;
@@ -1412,12 +1413,12 @@ namespace BagOperations
         // This function removes the black border lines on all four sides.
         private static void RemoveBorderLinesFromPage(ImGearRasterPage im, ImGearICBorderOptions option)
         {
-            BinaryBitmap myDIBImage;
+            RunLengthDib myDIBImage;
             ImGearDIB DIBImage = im.DIB;
 
-            if (DIBImage is BinaryBitmap)
+            if (DIBImage is RunLengthDib)
             {
-                myDIBImage = (BinaryBitmap)DIBImage;
+                myDIBImage = (RunLengthDib)DIBImage;
 
                 int dWidth = myDIBImage.Width;
                 int dHeight = myDIBImage.Height;
@@ -1430,12 +1431,12 @@ namespace BagOperations
                     ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
                     RemoveBorderRuns(myDIBImage, 1, option, 0, dHeight - 1, 1);
                     ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
-                    myDIBImage = (BinaryBitmap)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_90);
+                    myDIBImage = (RunLengthDib)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_90);
                     RemoveBorderRuns(myDIBImage, 3, option, 0, dWidth - 1, 1);
                     ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
                     RemoveBorderRuns(myDIBImage, 2, option, 0, dWidth - 1, 1);
                     ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
-                    myDIBImage = (BinaryBitmap)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_270);
+                    myDIBImage = (RunLengthDib)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_270);
                 }
                 else
                 {
@@ -1446,14 +1447,14 @@ namespace BagOperations
                     ScanBorderLines(myDIBImage, 0, dHeight - 1, 1);
                     ScanBorderLines(myDIBImage, dHeight - 1, 0, -1);
                     ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
-                    myDIBImage = (BinaryBitmap)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_90);
+                    myDIBImage = (RunLengthDib)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_90);
                     ScanBorderLines(myDIBImage, 0, dWidth - 1, 1);
                     ScanBorderLines(myDIBImage, dWidth - 2, 0, -1);
                     ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
                     ScanBorderLines(myDIBImage, 0, dWidth - 1, 1);
                     ScanBorderLines(myDIBImage, dWidth - 2, 0, -1);
                     ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
-                    myDIBImage = (BinaryBitmap)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_270);
+                    myDIBImage = (RunLengthDib)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_270);
                 }
                 // The rotations return new bitmaps, so the final one must be set back on the page.
                 im.a(myDIBImage);
@@ -1462,7 +1463,7 @@ namespace BagOperations
 
         //---------------------------------------------------------------------------
         // Walks the rows from start towards the middle and removes the long runs found near the border.
-        private static void ScanBorderLines(BinaryBitmap img, int start, int end, int step)
+        private static void ScanBorderLines(RunLengthDib img, int start, int end, int step)
         {
             int i, j, index;
             AT_BAG bag;
@@ -1586,7 +1587,7 @@ namespace BagOperations
         }
 
         //---------------------------------------------------------------------------
-        private static void RemoveBorderRuns(BinaryBitmap img, int side, ImGearICBorderOptions option, int first, int last, int step)
+        private static void RemoveBorderRuns(RunLengthDib img, int side, ImGearICBorderOptions option, int first, int last, int step)
         {
             int index;
             AT_BAG bag;
@@ -1669,9 +1670,9 @@ namespace BagOperations
         //---------------------------------------------------------------------------
         private static void ClearSmallBlobs(ImGearDIB im, int minWidth, int minHeight, int threshold)
         {
-            if (im is BinaryBitmap)
+            if (im is RunLengthDib)
             {
-                BinaryBitmap Image = (BinaryBitmap)im;
+                RunLengthDib Image = (RunLengthDib)im;
                 AT_BAG baseBag;
                 baseBag = new AT_BAG();
 
@@ -1761,7 +1762,7 @@ namespace BagOperations
         }
 
         //---------------------------------------------------------------------------
-        private static void FillBlobRows(ref AT_BAG baseBag, BinaryBitmap Image, int XMMPerPixel)
+        private static void FillBlobRows(ref AT_BAG baseBag, RunLengthDib Image, int XMMPerPixel)
         {
             int num, n;
 
@@ -1975,10 +1976,10 @@ namespace BagOperations
         {
             ImGearDIB DIBImage = im.DIB;
 
-            if (!(DIBImage is BinaryBitmap))
+            if (!(DIBImage is RunLengthDib))
                 return;
 
-            BinaryBitmap IGDib = (BinaryBitmap)DIBImage;
+            RunLengthDib IGDib = (RunLengthDib)DIBImage;
 
             AT_BAG bag;
             bag = new AT_BAG();
@@ -2051,7 +2052,7 @@ namespace BagOperations
             dRect.Left = dRect.Top = 0;
             dRect.Right = width - 1;
             dRect.Bottom = height - 1;
-            IGDib = (BinaryBitmap)ImageRegion.a(IGDib, dRect);
+            IGDib = (RunLengthDib)ImageRegion.a(IGDib, dRect);
 
             BagHelpers.InitBag(ref bag);
             if (!BlobTracer.ScanRegion(IGDib, ref bag, false, 0, 1))
@@ -2102,7 +2103,7 @@ namespace BagOperations
                     }
                 }
             }
-            IGDib = (BinaryBitmap)ImageRegion.a(IGDib, dRect);
+            IGDib = (RunLengthDib)ImageRegion.a(IGDib, dRect);
 
             if (cdwsize > 0)
             {
@@ -2157,8 +2158,8 @@ namespace BagOperations
                 }
 
                 dwsize = bag.dwCurrentSize;
-                BinaryBitmap myImage;
-                myImage = (BinaryBitmap)ImGearDIB.a(IGDib.Width, IGDib.Height, IGDib.ColorSpace, IGDib.ChannelDepths, true);
+                RunLengthDib myImage;
+                myImage = (RunLengthDib)ImGearDIB.a(IGDib.Width, IGDib.Height, IGDib.ColorSpace, IGDib.ChannelDepths, true);
 
                 for (j = 0; j < myImage.Height; j++)
                 {
@@ -2170,7 +2171,7 @@ namespace BagOperations
                 ImGearRectangle dRect1;
                 dRect1 = new ImGearRectangle(0, 0, myImage.Width, myImage.Height);
 
-                myImage = (BinaryBitmap)ImageRegion.a(myImage, dRect1);
+                myImage = (RunLengthDib)ImageRegion.a(myImage, dRect1);
 
                 for (x = 0; x < dwsize; x++)
                 {
@@ -2206,9 +2207,9 @@ namespace BagOperations
         {
             int maxGrayWidthOrHeight = 0;
 
-            if (ImGearPage is BinaryBitmap)
+            if (ImGearPage is RunLengthDib)
             {
-                BinaryBitmap image = (BinaryBitmap)ImGearPage;
+                RunLengthDib image = (RunLengthDib)ImGearPage;
                 bool doInvertFlag = false;
 
                 if (image.Palette != null)
@@ -2238,12 +2239,12 @@ namespace BagOperations
             bool bStandardDoc = true;
             ImGearDIB DIBImage = im.DIB;
 
-            if (DIBImage is BinaryBitmap)
+            if (DIBImage is RunLengthDib)
             {
                 ImageStatistics.a((ImGearRasterPage)im, 0.0, ImGearRotationModes.EXPAND, false);
                 // The bitmap is read again after the statistics call, because that call works on
                 // the page.
-                BinaryBitmap Image = (BinaryBitmap)im.DIB;
+                RunLengthDib Image = (RunLengthDib)im.DIB;
 
                 // Create bag
                 pro.Lists = null;
@@ -2267,7 +2268,7 @@ namespace BagOperations
                         break;
                 }
                 if (!bStandardDoc)
-                    Image = (BinaryBitmap)ImageRotator.a(Image, ImGearRotationValues.VALUE_180);
+                    Image = (RunLengthDib)ImageRotator.a(Image, ImGearRotationValues.VALUE_180);
 
                 im.a(Image);
             }
@@ -2399,12 +2400,12 @@ namespace BagOperations
             int bx = 0;
             int dist = 5;
 
-            if (im is BinaryBitmap)
+            if (im is RunLengthDib)
             {
                 int y, i, val, j, sumY, max, hp, cpID;
                 AT_BAGBLOCK tp;
                 RunNode node, prev, next;
-                BinaryBitmap Image = (BinaryBitmap)im;
+                RunLengthDib Image = (RunLengthDib)im;
 
                 BagHelpers.InitBag(ref Basee);
 

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 
 namespace FourierTransform
@@ -662,7 +663,7 @@ namespace FourierTransform
 
 			ImageGear.Core.ImGearArrayRef r;
 
-			App.Imaging.DibSource d = ((ImageGear.Core.ImGearPage) page).DIB as App.Imaging.DibSource;
+			ArrayDIB d = ((ImageGear.Core.ImGearPage) page).DIB as ArrayDIB;
 
 			int w1 = d.Width;
 			int h1 = d.Height;

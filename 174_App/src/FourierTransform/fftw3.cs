@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using System.Runtime.InteropServices;
 using ImageGear.Core;
@@ -164,7 +165,7 @@ namespace FourierTransform
             }
 
             // Initializing FFTW3 library
-            _fftwLoader.s(libpath);
+            _fftwLoader.LoadFromDirectory(libpath);
 
             // constructing the wrapper delegate for FFTW transform
             _wrapper = new TransformDelegate(FFTWTransform);
@@ -372,7 +373,7 @@ namespace FourierTransform
 
         private static TransformDelegate _wrapper = null;
         private static bool _isFFTWInitialized = false;
-        static private NativeLibraryLoader _fftwLoader = new NativeLibraryLoader(FftwNative.LibraryFileName, FftwNative.NoLibraryFileName);
+        static private LibraryLoader _fftwLoader = new LibraryLoader(FftwNative.LibraryFileName, FftwNative.NoLibraryFileName);
 
         #endregion // Class members
 	}

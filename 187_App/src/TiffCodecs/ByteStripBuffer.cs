@@ -1,6 +1,7 @@
 using ImageGear.Core;
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace TiffCodecs
 {

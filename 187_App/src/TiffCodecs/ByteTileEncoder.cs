@@ -1,6 +1,7 @@
 using ImageGear.Core;
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace TiffCodecs
 {
@@ -22,7 +23,7 @@ namespace TiffCodecs
 					      re.SamplesPerPixel, ri);
 		}
 
-		public override int SaveTile(ByteStream stream, int startRow, int xStart,
+		public override int SaveTile(EndianStream stream, int startRow, int xStart,
 					      int xCount, int plane)		
 		{	
 		    int nPixelN = rf.Length;

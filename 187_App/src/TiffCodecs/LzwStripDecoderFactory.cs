@@ -3,7 +3,8 @@ using System;
 using ImageGear.Core;
 using ImageGear.Formats;
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace TiffCodecs
 {
@@ -11,7 +12,7 @@ namespace TiffCodecs
     {
         #region Creator methods
 
-        public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream, IStripDecoderHost decoder)
+        public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, IStripDecoderHost decoder)
         {
             // DibBuffer targets get the planar-capable reader. Other targets are written row by
             // row.

@@ -2,14 +2,15 @@ using System;
 using ImageGear.Core;
 using ImageGear.Formats;
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace TiffCodecs
 {
     internal class LzwStripEncoderFactory : TiffCodec.TileCodecFactory
     {
         #region Creator methods
-        public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream, ColorConvertInfo convInfo, ConversionEncoder encoder)
+        public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, ConversionResult convInfo, ConversionEncoder encoder)
         {
             // The stream and the encoder are not used; the writer needs only the image, the header
             // and the conversion info.

@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.IO;
 using ImageGear.Core;
 using App.Core;
@@ -100,7 +101,7 @@ namespace TiffCodecs
             return i;
         }
 
-        public override int SaveTile(ByteStream stream, int startRow, int xStart, int xCount, int plane)
+        public override int SaveTile(EndianStream stream, int startRow, int xStart, int xCount, int plane)
         {
             int i = 0;
             // The byte order is taken from the output stream before filling, because 16-bit rows
@@ -110,7 +111,7 @@ namespace TiffCodecs
             // A new encoder and memory stream are created for each tile, so every strip is
             // compressed independently.
             lf = new LzwEncoder(8, false);
-            ll = ByteStream.a();
+            ll = EndianStream.a();
             i = lm.Invoke(startRow, xStart, xCount, plane);
 
             lf.Encode(lj, ll);

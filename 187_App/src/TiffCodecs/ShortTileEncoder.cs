@@ -1,7 +1,8 @@
 using System;
 using ImageGear.Core;
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace TiffCodecs
 {
@@ -26,7 +27,7 @@ namespace TiffCodecs
 					      rj.SamplesPerPixel, rn);
 		}
 
-		public override int SaveTile(ByteStream stream, int startRow, int xStart,
+		public override int SaveTile(EndianStream stream, int startRow, int xStart,
 					      int xCount, int plane)		
 		{	
 		    int nPixelN = rk.Length;

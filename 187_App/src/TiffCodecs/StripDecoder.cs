@@ -1,6 +1,7 @@
 using ImageGear.Core;
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace TiffCodecs
 {
@@ -50,7 +51,7 @@ namespace TiffCodecs
 		///<returns>
 		///The index of the row that we finished loading at.
 		///</returns>
-		public override int LoadStrip(ByteStream stream, int startRow, int plane)
+		public override int LoadStrip(EndianStream stream, int startRow, int plane)
 		{	
 		    // Every call decodes a full buffer length per row, so the buffer must hold exactly one
 		    // decoded row.

@@ -1,7 +1,8 @@
 using System;
 
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -11,7 +12,7 @@ namespace TiffCodecs
 {
 	internal class JpegReadCodecFactory : TiffCodec.StripCodecFactory
 	{
-		public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream, c.y decoder)
+		public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, Codecs.RowDecoder decoder)
 		{
 			TiffCodec.StripCodec result = null;
 			stream.a(IGByteOrder.LSB_FIRST);
@@ -40,7 +41,7 @@ namespace TiffCodecs
 	}
 	internal class JpegWriteCodecFactory : TiffCodec.TileCodecFactory
 	{
-		public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream, c.ColorConvertInfo convInfo, c.bd encoder)
+		public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, Codecs.ConversionResult convInfo, Codecs.RowEncoder encoder)
 		{
 			return new JpegStripEncoder(dib, header, convInfo);
 		}
@@ -55,7 +56,7 @@ namespace TiffCodecs
 	}
 	internal abstract class JpegStripDecoder : TiffCodec.StripCodec
 	{
-		public static JpegStripDecoder SelectDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream)
+		public static JpegStripDecoder SelectDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream)
 		{
 			if (header.LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT) != null || TiffCodec.IsJpegMarkerAt(stream, header.StripOffsets[0]))
 			{
@@ -71,7 +72,7 @@ namespace TiffCodecs
 			return new SynthesizedJpegDecoder(dib, header, stream);
 		}
 
-		private static bool IsSoiAt(ByteStream stream, int offset)
+		private static bool IsSoiAt(EndianStream stream, int offset)
 		{
 			stream.Seek((long)offset, IGSeekOrigin.SEEK_SET);
 			JPEGMarker jPEGMarker = (JPEGMarker)stream.a();
@@ -85,7 +86,7 @@ namespace TiffCodecs
 	}
 	internal partial class SingleStripJpegDecoder : JpegStripDecoder
 	{
-		public SingleStripJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream)
+		public SingleStripJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream)
 		{
 			this.ui = (DibBuffer)dib;
 			this.uj = header;
@@ -115,7 +116,7 @@ namespace TiffCodecs
 			}
 		}
 
-		private void ReadSegments(ByteStream stream, JpegFormat.y reader)
+		private void ReadSegments(EndianStream stream, JpegFormat.y reader)
 		{
 			JpegFormat.FormatBase item;
 			do
@@ -125,13 +126,13 @@ namespace TiffCodecs
 			while (item.Marker != JPEGMarker.EOI && item.Marker != JPEGMarker.SOS);
 		}
 
-		private void ReadTables(ByteStream stream, TiffCodec.TiffHeader header, JpegFormat.y reader)
+		private void ReadTables(EndianStream stream, TiffCodec.TiffHeader header, JpegFormat.y reader)
 		{
-			ImGearMetadataLeaf leaf = TiffCodec.LookUpTagLeaf(((c.__n4e07408562bedb8b60ce05c1)this.uj).a(), ImGearTIFTagIDs.JPEG_TABLES);
+			ImGearMetadataLeaf leaf = TiffCodec.LookUpTagLeaf(((Codecs.FormatInfoBase)this.uj).a(), ImGearTIFTagIDs.JPEG_TABLES);
 			if (leaf != null && leaf.Data is Array)
 			{
 				byte[] array = leaf.Data as byte[];
-				ByteStream tableStream = ByteStream.a(array, 0, array.Length, IGStreamAccess.SA_READ);
+				EndianStream tableStream = EndianStream.a(array, 0, array.Length, IGStreamAccess.SA_READ);
 				tableStream.a(IGByteOrder.LSB_FIRST);
 				this.ReadSegments(tableStream, reader);
 			}
@@ -139,7 +140,7 @@ namespace TiffCodecs
 			this.ReadSegments(stream, reader);
 		}
 
-		public JpegFormat.y ParseHeaders(ByteStream stream, TiffCodec.TiffHeader header)
+		public JpegFormat.y ParseHeaders(EndianStream stream, TiffCodec.TiffHeader header)
 		{
 			JpegFormat.y reader = new JpegFormat.y();
 			reader.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.JPEG, 46);
@@ -178,7 +179,7 @@ namespace TiffCodecs
 			return reader;
 		}
 
-		private void ReparseStripHeader(ByteStream stream)
+		private void ReparseStripHeader(EndianStream stream)
 		{
 			long position = stream.Position;
 			byte b = stream.ReadByte();
@@ -199,7 +200,7 @@ namespace TiffCodecs
 			}
 		}
 
-		public override int LoadStrip(ByteStream stream, int startRow, int plane)
+		public override int LoadStrip(EndianStream stream, int startRow, int plane)
 		{
 			int num = Math.Min(this.uj.RowsPerStrip, this.ui.Height - startRow);
 			if (num == 0)
@@ -227,7 +228,7 @@ namespace TiffCodecs
 	}
 	internal partial class InterchangeJpegDecoder : JpegStripDecoder
 	{
-		public InterchangeJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream)
+		public InterchangeJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream)
 		{
 			this.ul = (DibBuffer)dib;
 			this.um = header;
@@ -252,7 +253,7 @@ namespace TiffCodecs
 			this.b = new DibBuffer(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
 		}
 
-		public override int LoadStrip(ByteStream stream, int startRow, int plane)
+		public override int LoadStrip(EndianStream stream, int startRow, int plane)
 		{
 			int num = Math.Min(this.um.RowsPerStrip, this.ul.Height - startRow);
 			if (num == 0)
@@ -294,7 +295,7 @@ namespace TiffCodecs
 			return startRow + num;
 		}
 
-		private JpegFormat.y ReadHeaders(ByteStream stream, int stripOffset)
+		private JpegFormat.y ReadHeaders(EndianStream stream, int stripOffset)
 		{
 			stream.a(IGByteOrder.LSB_FIRST);
 			JpegFormat.y reader = new JpegFormat.y();
@@ -314,7 +315,7 @@ namespace TiffCodecs
 			return reader;
 		}
 
-		public JpegFormat.y SeekAndParseHeaders(ByteStream stream, TiffCodec.TiffHeader header)
+		public JpegFormat.y SeekAndParseHeaders(EndianStream stream, TiffCodec.TiffHeader header)
 		{
 			stream.Seek((long)header.JPEGInterchangeFormat, IGSeekOrigin.SEEK_SET);
 			new JpegFormat();
@@ -323,7 +324,7 @@ namespace TiffCodecs
 	}
 	internal partial class SynthesizedJpegDecoder : JpegStripDecoder
 	{
-		public SynthesizedJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream)
+		public SynthesizedJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream)
 		{
 			this.uo = (DibBuffer)dib;
 			this.up = header;
@@ -334,7 +335,7 @@ namespace TiffCodecs
 			}
 		}
 
-		public override int LoadStrip(ByteStream stream, int startRow, int plane)
+		public override int LoadStrip(EndianStream stream, int startRow, int plane)
 		{
 			int num = Math.Min(this.up.RowsPerStrip, this.uo.Height - startRow);
 			if (num == 0)
@@ -379,7 +380,7 @@ namespace TiffCodecs
 			return startRow + num;
 		}
 
-		public JpegFormat.y SynthesizeHeaders(ByteStream stream, TiffCodec.TiffHeader header)
+		public JpegFormat.y SynthesizeHeaders(EndianStream stream, TiffCodec.TiffHeader header)
 		{
 			JpegFormat.y reader = new JpegFormat.y();
 			JpegFormat.ad.FrameComponent[] array = new JpegFormat.ad.FrameComponent[this.up.SamplesPerPixel];
@@ -469,7 +470,7 @@ namespace TiffCodecs
 			return reader;
 		}
 
-		private JpegFormat.ae.af[] ReadHuffmanTables(ByteStream stream, int[] offsets, byte tableClass)
+		private JpegFormat.ae.af[] ReadHuffmanTables(EndianStream stream, int[] offsets, byte tableClass)
 		{
 			JpegFormat.ae.af[] array = new JpegFormat.ae.af[offsets.Length];
 			for (int i = 0; i < offsets.Length; i++)
@@ -482,7 +483,7 @@ namespace TiffCodecs
 	}
 	internal partial class JpegStripEncoder : TiffCodec.TileCodec
 	{
-		private void WriteJpegStrip(ImGearRasterPage page, ByteStream stream, ColorConvertInfo convInfo)
+		private void WriteJpegStrip(ImGearRasterPage page, EndianStream stream, ConversionResult convInfo)
 		{
 			if (convInfo == null)
 			{
@@ -492,22 +493,22 @@ namespace TiffCodecs
 			stream.a(IGByteOrder.LSB_FIRST);
 			this.uw = new JpegFormat.y();
 			this.uw.InitFieldsFromPage(page, convInfo, this.uu);
-			stream.__nef2d127de37b942baad06145((ushort)JPEGMarker.SOI);
+			stream.PageCollectionBase((ushort)JPEGMarker.SOI);
 			JpegFormat.a(this.uw, stream, (ImGearMetadataHead)null);
 			if (this.us.Compression == ImGearTIFFCompression.JPEG)
 			{
 				this.us.StripOffsets[0] = (int)stream.Position;
 			}
 			JpegFormat.a(this.uw, stream, this.ut);
-			stream.__nef2d127de37b942baad06145((ushort)JPEGMarker.EOI);
+			stream.PageCollectionBase((ushort)JPEGMarker.EOI);
 			stream.a(iGColorOrder);
 		}
 
-		private void EncodeBuffer(ByteStream stream)
+		private void EncodeBuffer(EndianStream stream)
 		{
 			ImGearRasterPage imGearRasterPage = new ImGearRasterPage();
 			((ImGearPage)imGearRasterPage).a(this.ut);
-			using (ColorConvertInfo convInfo = JpegFormat.a(imGearRasterPage, this.uu, true, (ImGearSaveOptions)null))
+			using (ConversionResult convInfo = JpegFormat.a(imGearRasterPage, this.uu, true, (ImGearSaveOptions)null))
 			{
 				this.WriteJpegStrip(imGearRasterPage, stream, convInfo);
 			}
@@ -517,7 +518,7 @@ namespace TiffCodecs
 		{
 		}
 
-		public override int SaveTile(ByteStream stream, int startRow, int xStart, int xCount, int plane)
+		public override int SaveTile(EndianStream stream, int startRow, int xStart, int xCount, int plane)
 		{
 			int num = startRow;
 			ImGearArrayRef raster;

@@ -1,3 +1,4 @@
+using App.Metadata;
 using App.Core;
 
 using ImageGear.Core;
@@ -14,7 +15,7 @@ internal class DeflateStripDecoder : TiffCodec.StripCodec {
  private ImGearDIB targetDib;
  private int rowsPerStrip;
  private int currentStripBytes;
- private ByteStream input;
+ private EndianStream input;
  private int stripIndex;
  private int rowBytes;
  private bool planar;
@@ -60,7 +61,7 @@ internal class DeflateStripDecoder : TiffCodec.StripCodec {
   }
  }
 
- private void BeginStrip(ByteStream stream, long stripBytes) {
+ private void BeginStrip(EndianStream stream, long stripBytes) {
   byte compressionInfo = stream.ReadByte();
   byte flags = stream.ReadByte();
   int windowBits = 0;
@@ -102,7 +103,7 @@ internal class DeflateStripDecoder : TiffCodec.StripCodec {
    DeflateCodec.ReadOutput(ref state, buffer, 0L, length);
  }
 
- public override int LoadStrip(ByteStream stream, int startRow, int plane) {
+ public override int LoadStrip(EndianStream stream, int startRow, int plane) {
   // Strips are assumed to arrive in file order, because the byte count is taken from a running
   // index that only Increments.
   currentStripBytes = stripHeader.StripBytes[stripIndex++];
@@ -121,7 +122,7 @@ internal class DeflateStripDecoder : TiffCodec.StripCodec {
   return row;
  }
 
- public DeflateStripDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream) {
+ public DeflateStripDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream) {
   predictor = TiffCodec.TiffPredictorType.NONE;
   codec = new DeflateCodec();
   stripHeader = header;

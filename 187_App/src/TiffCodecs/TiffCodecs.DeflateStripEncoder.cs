@@ -2,7 +2,9 @@ using System;
 
 using App.Core;
 
-using c;
+using Codecs;
+
+using App.Metadata;
 
 using ImageGear.Core;
 
@@ -64,8 +66,8 @@ internal partial class DeflateStripEncoder : TiffCodec.TileCodec {
   return 0;
  }
 
- private void WriteStrip(ByteStream stream, int unused, ref int headerPosition) {
-  ByteStream output = stream;
+ private void WriteStrip(EndianStream stream, int unused, ref int headerPosition) {
+  EndianStream output = stream;
   int written = 0;
   ushort zlibHeader = 0;
   DeflateCodec.DeflateState state = new DeflateCodec.DeflateState();
@@ -92,7 +94,7 @@ internal partial class DeflateStripEncoder : TiffCodec.TileCodec {
   state.pIntPngMemBuf = null;
  }
 
- public override int SaveTile(ByteStream stream, int startRow, int xStart, int xCount, int plane) {
+ public override int SaveTile(EndianStream stream, int startRow, int xStart, int xCount, int plane) {
   int headerPosition = 0;
   this.xStart = xStart;
   this.xCount = xCount;
@@ -110,12 +112,12 @@ internal partial class DeflateStripEncoder : TiffCodec.TileCodec {
  }
 
  private struct AT_TIF_WRITE_TRANSFER_DATA {
-  public ByteStream ios_Img;
+  public EndianStream ios_Img;
   public DeflateStripEncoder Saver;
   public int dwChunkSize;
-  public ColorConvertInfo convInfo;
+  public ConversionResult convInfo;
 
-  public bool Initialize(ByteStream output, DeflateStripEncoder saver, int chunkSize, ColorConvertInfo info) {
+  public bool Initialize(EndianStream output, DeflateStripEncoder saver, int chunkSize, ConversionResult info) {
    ios_Img = output;
    Saver = saver;
    dwChunkSize = chunkSize;

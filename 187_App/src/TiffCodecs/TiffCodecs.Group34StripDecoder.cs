@@ -2,7 +2,9 @@ using System;
 
 using App.Core;
 
-using c;
+using Codecs;
+
+using App.Metadata;
 
 using ImageGear.Core;
 using ImageGear.Formats.TIF;
@@ -11,16 +13,16 @@ namespace TiffCodecs {
 internal class Group34StripDecoder : TiffCodec.StripCodec {
  private ImGearDIB dib;
  private TiffCodec.TiffGroup34Types group34Type;
- private DecoderBase decoder;
+ private IFaxDecoder decoder;
  private int rowsPerStrip;
  private bool byteAligned;
  private bool eolRequired;
 
- private DecoderBase CreateDecoder(bool reverseFillOrder, bool photoFlag) {
+ private IFaxDecoder CreateDecoder(bool reverseFillOrder, bool photoFlag) {
   return new CcittDecoder(reverseFillOrder, photoFlag);
  }
 
- public override int LoadStrip(ByteStream stream, int startRow, int plane) {
+ public override int LoadStrip(EndianStream stream, int startRow, int plane) {
   // The last strip may be short: with 10 rows per strip and a 25-row image, the strip at row 20
   // decodes only 5 rows.
   int rows = Math.Min(rowsPerStrip, dib.Height - startRow);

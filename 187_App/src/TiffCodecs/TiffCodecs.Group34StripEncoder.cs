@@ -1,6 +1,8 @@
 using App.Core;
 
-using c;
+using Codecs;
+
+using App.Metadata;
 
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -9,27 +11,27 @@ namespace TiffCodecs {
 internal class Group34StripEncoder : TiffCodec.TileCodec {
  private TiffCodec.TiffHeader stripHeader;
  private ImGearDIB targetDib;
- private IEncoder encoder;
+ private IFaxEncoder encoder;
  private int rowsPerBlock;
  private int tileWidth;
  private bool tiled;
- private ByteStream output;
+ private EndianStream output;
 
- private IEncoder CreateGroup4Encoder(ByteStream stream, bool reverseFillOrder, bool keepPixels, int width) {
+ private IFaxEncoder CreateGroup4Encoder(EndianStream stream, bool reverseFillOrder, bool keepPixels, int width) {
   return new Group4Encoder(stream, reverseFillOrder, keepPixels, width);
  }
 
- private IEncoder CreateGroup3TwoDEncoder(ByteStream stream, IGGroup31dTypes type, bool reverseFillOrder, bool keepPixels, int width, int stripCount) {
+ private IFaxEncoder CreateGroup3TwoDEncoder(EndianStream stream, IGGroup31dTypes type, bool reverseFillOrder, bool keepPixels, int width, int stripCount) {
   return new Group3TwoDEncoder(stream, type, reverseFillOrder, keepPixels, width, stripCount);
  }
 
- private IEncoder CreateGroup3OneDEncoder(ByteStream stream, bool reverseFillOrder, bool keepPixels, int width, IGGroup31dTypes type, bool eolFlag, bool classFFlag) {
+ private IFaxEncoder CreateGroup3OneDEncoder(EndianStream stream, bool reverseFillOrder, bool keepPixels, int width, IGGroup31dTypes type, bool eolFlag, bool classFFlag) {
   return new Group3OneDEncoder(stream, reverseFillOrder, keepPixels, width, type, eolFlag, classFFlag);
  }
 
  public override void Reset() { }
 
- public Group34StripEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream stream) {
+ public Group34StripEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream) {
   stripHeader = header;
   output = stream;
   bool eolFlag;

@@ -2,7 +2,8 @@ using System;
 using ImageGear.Core;
 using ImageGear.Formats;
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace TiffCodecs {
 	internal partial class TiffGenericStripCodec : TiffCodec.StripCodec	{
@@ -20,7 +21,7 @@ namespace TiffCodecs {
 
 		}
 
-		public override int LoadStrip(ByteStream stream, int startRow, int plane) {
+		public override int LoadStrip(EndianStream stream, int startRow, int plane) {
 
 			int size = bitArray.Length;
 			int i = startRow;

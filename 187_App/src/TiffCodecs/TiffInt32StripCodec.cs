@@ -2,7 +2,8 @@ using System;
 using ImageGear.Core;
 using ImageGear.Formats;
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace TiffCodecs {
 	internal partial class TiffInt32StripCodec : TiffCodec.StripCodec {
@@ -19,7 +20,7 @@ namespace TiffCodecs {
 				header.SamplesPerPixel, IsPlanar);
 		}
 
-		public override int LoadStrip(ByteStream stream, int startRow, int plane) {
+		public override int LoadStrip(EndianStream stream, int startRow, int plane) {
 			int size = intArray.Length;
 			bool isPlanar = header.PlanarConfig
 				== TiffCodec.TiffPlanarConfigurations.PLANAR;

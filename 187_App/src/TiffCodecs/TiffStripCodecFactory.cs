@@ -2,12 +2,13 @@ using System;
 using ImageGear.Core;
 using ImageGear.Formats;
 using App.Core;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace TiffCodecs {
 	internal class TiffStripCodecFactory : TiffCodec.StripCodecFactory {
 		public override TiffCodec.StripCodec Create(ImGearDIB dib,
-			TiffCodec.TiffHeader header, ByteStream stream, RowDecoder decoder)
+			TiffCodec.TiffHeader header, EndianStream stream, RowDecoder decoder)
 		{
 			TiffCodec.StripCodec res = null;
 			if (dib is DibBuffer)

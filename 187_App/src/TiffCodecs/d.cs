@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.IO;
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -9,7 +10,7 @@ namespace TiffCodecs
     internal partial class LzwStripReader : TiffCodec.StripCodec
     {
         #region Constructor methods
-        public LzwStripReader(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream Stream)
+        public LzwStripReader(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream Stream)
         {
             this.a = (DibRowWriter)dib;
             kv = header;
@@ -38,7 +39,7 @@ namespace TiffCodecs
 
         #region Methods
 
-        public override int LoadStrip(ByteStream stream, int startRow, int plane)
+        public override int LoadStrip(EndianStream stream, int startRow, int plane)
         {
             // The last strip may hold fewer rows than RowsPerStrip. For example, 10 rows per strip
             // and a height of 25 give 5 rows for the strip starting at row 20.
@@ -66,7 +67,7 @@ namespace TiffCodecs
     internal partial class PlanarLzwStripReader : TiffCodec.StripCodec
     {
         #region Constructor methods
-        public PlanarLzwStripReader(ImGearDIB dib, TiffCodec.TiffHeader header, ByteStream Stream)
+        public PlanarLzwStripReader(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream Stream)
         {
             this.a = dib;
             kz = header;
@@ -78,7 +79,7 @@ namespace TiffCodecs
         #endregion
 
         #region Methods
-        private void LoadStringTable(ByteStream input)
+        private void LoadStringTable(EndianStream input)
         {
             int nextCodeLength = 8;
             bool createStringTable = false;
@@ -97,7 +98,7 @@ namespace TiffCodecs
             la = new LzwDecoder(nextCodeLength, createStringTable);
         }
 
-        public override int LoadStrip(ByteStream stream, int startRow, int plane)
+        public override int LoadStrip(EndianStream stream, int startRow, int plane)
         {
             this.LoadStringTable(stream);
             // Depths above 8 bits, other than 12, decode as 16-bit samples, which doubles the byte

@@ -136,6 +136,18 @@ namespace App.Metadata
 		public bool CommitPendingLicenses()
 		{
 			syncMutex.WaitOne();
+			try
+			{
+				return CommitPendingLicensesLocked();
+			}
+			finally
+			{
+				syncMutex.ReleaseMutex();
+			}
+		}
+
+		private bool CommitPendingLicensesLocked()
+		{
 			int index;
 			int remaining;
 			byte[] feature;
@@ -186,7 +198,6 @@ namespace App.Metadata
 					}
 				}
 			}
-			syncMutex.ReleaseMutex();
 			return((((valid))));
 		}
 

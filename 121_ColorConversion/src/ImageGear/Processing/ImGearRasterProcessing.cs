@@ -133,6 +133,115 @@ namespace ImageGear.Processing
 		}
 
 		/// <summary>
+		/// Converts pixel, given in colorSpace and channelDepths (palette for an indexed pixel),
+		/// into the format of page.
+		/// </summary>
+		public static void ConvertPixelFormat(ImGearPixel pixel, ImGearColorSpace colorSpace, int[] channelDepths, ImGearRGBQuad[] palette, ImGearRasterPage page)
+		{
+			Require(Verifier.IsPageValid(page) && pixel != null && channelDepths != null && pixel.ChannelCount == channelDepths.Length);
+			ImGearPixel converted = new ImGearPixel(page.DIB.ChannelCount, page.DIB.BitsPerChannel);
+			using (ColorTransform transform = ColorConversionFactory.Create3(colorSpace, palette, channelDepths,
+				page.DIB.ColorSpace, page.DIB.ChannelDepths, ColorConversionFactory.Options.Default))
+			{
+				transform.Transform(new ImGearArrayRef(pixel.Channels), new ImGearArrayRef(converted.Channels), 1);
+			}
+			pixel.Channels = converted.Channels;
+			pixel.BitDepth = converted.BitDepth;
+		}
+
+		/// <summary>
+		/// Smooths the colour channels with a square mean filter; size picks the window as in the
+		/// mean filter (1 for 3x3 up to 4 for 9x9).
+		/// </summary>
+		public static void Smooth(ImGearRasterPage page, int size)
+		{
+			Require(Verifier.CanApplySmooth(page));
+			ApplyInRoi(page, (dib, rect) => Convolution.ApplyMeanFilter(dib, size, 0, dib.ColorSpace.ColorChannelCount, rect));
+		}
+
+		/// <summary>
+		/// Blurs the colour channels with a Gaussian of the given radius (its sigma).
+		/// </summary>
+		public static void GaussianBlur(ImGearRasterPage page, double radius)
+		{
+			Require(Verifier.CanApplyGaussianBlur(page));
+			ApplyInRoi(page, (dib, rect) => Convolution.ApplySmooth1D(dib, radius, 0, dib.ColorSpace.ColorChannelCount, rect));
+		}
+
+		/// <summary>
+		/// Inverts the colour channels; a bilevel page with a palette over the whole image has its
+		/// palette inverted instead.
+		/// </summary>
+		public static void InvertContrast(ImGearRasterPage page)
+		{
+			Require(Verifier.CanApplyInvertContrast(page));
+			ApplyInRoi(page, delegate(ImGearDIB dib, IImGearRectangle rect)
+			{
+				if (dib is RunLengthDib)
+				{
+					return PaletteContrastHelper.ApplyContrastMode((RunLengthDib)dib, ImGearContrastModes.AUTO,
+						rect == null ? new ImGearRectangle(0, 0, dib.Width, dib.Height) : (ImGearRectangle)rect);
+				}
+				return ContrastProcessor.ApplyContrast(dib, ImGearContrastModes.AUTO, 0, dib.ColorSpace.ColorChannelCount, rect, false);
+			});
+		}
+
+		/// <summary>
+		/// A new grayscale page holding a copy of one channel of page.
+		/// </summary>
+		public static ImGearRasterPage CreateChannelCopy(ImGearRasterPage page, int channel)
+		{
+			Require(Verifier.IsPageValid(page) && channel >= 0 && channel < page.DIB.ChannelCount);
+			return RasterOperations.CloneChannel(new ImGearChannelRef(page, channel)).Content;
+		}
+
+		public static void RemoveChannel(ImGearRasterPage page, int channel)
+		{
+			Require(Verifier.IsPageValid(page) && page.DIB.ChannelCount > 1 && channel >= 0 && channel < page.DIB.ChannelCount);
+			page.InternalDIB = RasterOperations.RemoveChannel(page.DIB, channel);
+		}
+
+		/// <summary>
+		/// Scrambles the pixels (inside the ROI's bounds, if any) with the password; Decrypt with
+		/// the same password restores them.
+		/// </summary>
+		public static void Encrypt(ImGearRasterPage page, string password)
+		{
+			Require(Verifier.IsPageValid(page) && Verifier.CanApplyCrypt(page, password));
+			page.InternalDIB = ScrambleFacade.Encrypt(page.DIB, password, WorkArea(page));
+		}
+
+		public static void Decrypt(ImGearRasterPage page, string password)
+		{
+			Require(Verifier.IsPageValid(page) && Verifier.CanApplyCrypt(page, password));
+			page.InternalDIB = ScrambleFacade.Decrypt(page.DIB, password, WorkArea(page));
+		}
+
+		private static ImGearRectangle WorkArea(ImGearRasterPage page)
+		{
+			return page.ROI == null ? new ImGearRectangle(0, 0, page.DIB.Width, page.DIB.Height) : page.ROI.BoundRectangle;
+		}
+
+		/// <summary>
+		/// Runs a DIB operation over the page's ROI: a rectangle is handed to the operation, a mask
+		/// is processed on a copy of its bounds and copied back where the mask is set.
+		/// </summary>
+		private static void ApplyInRoi(ImGearRasterPage page, Func<ImGearDIB, IImGearRectangle, ImGearDIB> operation)
+		{
+			if (page.ROI is ImGearROIMask)
+			{
+				ImGearRasterPage area = page.DuplicateRect(page.ROI.BoundRectangle);
+				if (area != null)
+				{
+					area.InternalDIB = operation(area.DIB, null);
+					page.CopyMaskedPixels(area);
+				}
+				return;
+			}
+			page.InternalDIB = operation(page.DIB, page.ROI == null ? null : (IImGearRectangle)page.ROI.BoundRectangle);
+		}
+
+		/// <summary>
 		/// Runs one row through the DICOM display LUT into destination; a LUT with fewer channels
 		/// than the row uses its last one for the rest.
 		/// </summary>

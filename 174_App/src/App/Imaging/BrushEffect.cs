@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 using BagOperations;
@@ -10,7 +11,7 @@ namespace App.Imaging
 ///@implements ("Motion kernel.HorizontalSmoothness")
 ///@implements ("Motion kernel.ApplyInRectangle")
 ///</summary>
-internal class BrushEffect : ImageEffectBase
+internal class BrushEffect : ColorConversion.SourceRegion
    {
    /// <summary>
    /// Both buffers share element type and width; the diffusion buffer also holds vertical and
@@ -47,25 +48,25 @@ internal class BrushEffect : ImageEffectBase
       Type elementType;
 
       // Binary bitmaps have no typed pixel array, so their rows are buffered as bytes.
-      if(dib is BinaryBitmap)
+      if(dib is RunLengthDib)
          { elementType = typeof(byte); }
       else
-         { elementType = ((DibSource)dib).a.GetType().GetElementType(); }
+         { elementType = ((ArrayDIB)dib).a.GetType().GetElementType(); }
 
       // Holds brushSize rows plus verticalDiffusion rows above and below, padded by
       // horizontalDiffusion pixels per side.
-      this.diffusionBuffer.Initialize(base.c, this.brushSize + 2 * this.verticalDiffusion, this.horizontalDiffusion, elementType, channelCount);
-      this.brushBuffer.Initialize(base.c, this.brushSize, 0, elementType, channelCount);
+      this.diffusionBuffer.Initialize(base.Width, this.brushSize + 2 * this.verticalDiffusion, this.horizontalDiffusion, elementType, channelCount);
+      this.brushBuffer.Initialize(base.Width, this.brushSize, 0, elementType, channelCount);
 
       // The upper margin is filled by repeating the first rectangle row, standing in for rows
       // above the image.
       for(row = 1; row <= this.verticalDiffusion; row++)
          {
-         this.diffusionBuffer.LoadRow(this.sourceDib, base.a, base.b);
+         this.diffusionBuffer.LoadRow(this.sourceDib, base.Left, base.Top);
          }
       for(offset = 0; row < this.diffusionBuffer.rows.Length; row++, offset++)
          {
-         this.diffusionBuffer.LoadRow(this.sourceDib, base.a, base.b + offset);
+         this.diffusionBuffer.LoadRow(this.sourceDib, base.Left, base.Top + offset);
          }
       }
 
@@ -74,11 +75,11 @@ internal class BrushEffect : ImageEffectBase
       {
       // Loads rows ahead by the vertical margin, clamped to the rectangle's last row.
       y += this.verticalDiffusion;
-      if(y > base.f)
-         {y = base.f;}
+      if(y > base.Bottom)
+         {y = base.Bottom;}
       for(int index = 0; index < this.brushSize; index++)
          {
-         this.diffusionBuffer.LoadRow(this.sourceDib, base.a, y + index);
+         this.diffusionBuffer.LoadRow(this.sourceDib, base.Left, y + index);
          }
       }
    }

@@ -1,3 +1,4 @@
+using App.Metadata;
 namespace App.Imaging
 {
     using ImageGear.Core;
@@ -14,7 +15,7 @@ namespace App.Imaging
         private int diameter;
         private ImGearBrushType brushType;
         private ImGearPixel fillColor;
-        private DibSource source;
+        private ArrayDIB source;
         private ushort[,] kernel;
         private ushort[,] coverage;
         private int smoothness;
@@ -25,7 +26,7 @@ namespace App.Imaging
         /// </summary>
         public BrushEffect2(ImGearDIB dib, int pointSize, ImGearBrushType pointType, int smoothness, ImGearPixel color)
         {
-            this.source = (DibSource) dib;
+            this.source = (ArrayDIB) dib;
             this.diameter = pointSize * 2;
             this.brushType = pointType;
             if (smoothness >= ((pointSize * 3) / 4))
@@ -170,7 +171,7 @@ namespace App.Imaging
         /// Builds a new image. It starts as a flat fill colour or as a copy of the source, then
         /// places one dab per grid cell in random order, so later dabs paint over earlier ones.
         /// </summary>
-        private DibSource Render()
+        private ArrayDIB Render()
         {
             int width = ((ImGearDIB) this.source).Width;
             int height = ((ImGearDIB) this.source).Height;
@@ -184,7 +185,7 @@ namespace App.Imaging
             {
                 return this.source;
             }
-            DibSource destDIB = new DibSource(width, height, ((ImGearDIB) this.source).ColorSpace, ((ImGearDIB) this.source).ChannelDepths, true);
+            ArrayDIB destDIB = new ArrayDIB(width, height, ((ImGearDIB) this.source).ColorSpace, ((ImGearDIB) this.source).ChannelDepths, true);
             ImGearDIB.a((ImGearDIB) destDIB, (ImGearDIB) this.source);
             sbyte[] sourceS8 = null;
             byte[] sourceU8 = null;

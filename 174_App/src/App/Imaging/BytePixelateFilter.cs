@@ -1,3 +1,4 @@
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.Processing;
 
@@ -13,7 +14,7 @@ namespace App.Imaging
         int m_maxOffset;
 
 
-        public BytePixelateFilter(DibSource srcdib, ImGearPixelateFillParams fillParams,
+        public BytePixelateFilter(ArrayDIB srcdib, ImGearPixelateFillParams fillParams,
             ImGearPixelateCellParams cellParams, ImGearPixelateBorderParams borderParams,
             int channel, int count, IImGearRectangle rect)
             : base(srcdib, fillParams, cellParams, borderParams, channel, count, rect)

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 using BagOperations;
@@ -9,7 +10,7 @@ namespace App.Imaging
 ///@implements ("Pinched kernel.ApplyInRectangle")
 ///@implements ("Pinched kernel.InterpolationKernel")
 ///</summary>
-internal class CoordinateRemapEffect : ImageEffectBase
+internal class CoordinateRemapEffect : ColorConversion.SourceRegion
    {
    public ImGearDIB source;
    public bool interpolate;
@@ -51,13 +52,13 @@ internal class CoordinateRemapEffect : ImageEffectBase
    //-------------------------------------------
    public virtual ImGearDIB ProcessStd()
       {
-      DibSource dstDib;
+      ArrayDIB dstDib;
       int column, row;
 
-      DibSource src = (DibSource)source;
+      ArrayDIB src = (ArrayDIB)source;
       int width = source.Width;
       int height = source.Height;
-      dstDib = (DibSource)ImGearDIB.a( width, height, src.ColorSpace, src.ChannelDepths, true);
+      dstDib = (ArrayDIB)ImGearDIB.a( width, height, src.ColorSpace, src.ChannelDepths, true);
       // The copy puts the source into the new DIB, so pixels outside the rectangle keep their
       // values.
       ImGearDIB.a(dstDib, src);
@@ -77,11 +78,11 @@ internal class CoordinateRemapEffect : ImageEffectBase
       int[] srcXCoord = new int[source.Width];
       int[] srcYCoord = new int[source.Width];
 
-      for(row = base.b; row <= base.f; row++)
+      for(row = base.Top; row <= base.Bottom; row++)
          {
-         dstOffset = dstDib.q(row) + base.a * channelCount;
+         dstOffset = dstDib.q(row) + base.Left * channelCount;
          GetSourceCoordinates(row, srcXCoord, srcYCoord);
-         for(column = base.a; column <= base.e; column++, dstOffset += channelCount)
+         for(column = base.Left; column <= base.Right; column++, dstOffset += channelCount)
             {
             int dstIndex = dstOffset;
             int xsrc = srcXCoord[column];
@@ -124,13 +125,13 @@ internal class CoordinateRemapEffect : ImageEffectBase
    //-------------------------------------------
    public virtual ImGearDIB ProcessRunEnds()
       {
-      BinaryBitmap dstDib;
+      RunLengthDib dstDib;
       int column, row;
 
-      BinaryBitmap src = (BinaryBitmap)source;
+      RunLengthDib src = (RunLengthDib)source;
       int width = source.Width;
       int height = source.Height;
-      dstDib = (BinaryBitmap)ImGearDIB.a( width, height, src.ColorSpace, src.ChannelDepths, true);
+      dstDib = (RunLengthDib)ImGearDIB.a( width, height, src.ColorSpace, src.ChannelDepths, true);
       
       // Rows are padded to 32-bit boundaries: width 33 gives 8 bytes.
       int stride = (width + 31 & ~31) >> 3;

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 using ImageGear.Processing;
@@ -70,7 +71,7 @@ namespace App.Imaging
 			textureDepth = texture.BitsPerChannel;
 			textureSigned = texture.Signed;
 			midValue = 0;
-			textureData = ((DibSource) texture).a;
+			textureData = ((ArrayDIB) texture).a;
 			
 			switch (textureDepth)
 			{
@@ -110,7 +111,7 @@ namespace App.Imaging
 			
 			textureWidth = texture.Width;
 			textureHeight = texture.Height;
-			textureStride = ((DibSource) texture).ct();
+			textureStride = ((ArrayDIB) texture).ct();
 			textureChannels = texture.ChannelCount;
 			// The depth is scaled for 8-bit data: 16-bit data divides by 256 here and by 65536
 			// again at the end.
@@ -163,7 +164,7 @@ namespace App.Imaging
 			if (textureData == null)
 				return source;
 
-			if (source is DibSource)
+			if (source is ArrayDIB)
 				return base.ProcessStd();
 
 			return base.ProcessRunEnds();
@@ -191,9 +192,9 @@ namespace App.Imaging
 			int gradientX = 0, gradientY = 0;
 			float amount = (float) 0.0F;
 
-			// Only columns from base.a through base.e are written; the others keep their old
+			// Only columns from base.Left through base.Right are written; the others keep their old
 			// contents.
-			for (column = base.a; column <= base.e; column++)
+			for (column = base.Left; column <= base.Right; column++)
 			{
 				int sampleColumn = columnOffsets[column];
 				int nextColumn = sampleColumn + 1;
@@ -289,7 +290,7 @@ namespace App.Imaging
         {
             TextureDisplacement effect = new TextureDisplacement(dib, texture, depth, scale, xOffset, yOffset, smoothness, invert, rect);
 
-            if (dib is DibSource)
+            if (dib is ArrayDIB)
                 return effect.ProcessStd();
 
             return effect.ProcessRunEnds();
@@ -509,7 +510,7 @@ namespace App.Imaging
             WaveDisplacement effect = new WaveDisplacement(dib, null, smoothness, null);
             effect.Configure(amplitude, xWaveGrad, yWaveGrad, xPeriod, xOffset, yPeriod, yOffset, angle);
 
-            if (dib is DibSource)
+            if (dib is ArrayDIB)
                 return effect.ProcessStd();
             else
                 return effect.ProcessRunEnds();
@@ -526,7 +527,7 @@ namespace App.Imaging
 				{
 					TextureDisplacement smallZigZag = new TextureDisplacement(dib, CreateSmallZigZag(width, height), depth, 1, 0, 0, smoothness, invert, rect);
 
-					if (dib is DibSource)
+					if (dib is ArrayDIB)
 						return smallZigZag.ProcessStd();
 
 					return smallZigZag.ProcessRunEnds();
@@ -535,7 +536,7 @@ namespace App.Imaging
 				{
 					TextureDisplacement bigZigZag = new TextureDisplacement(dib, CreateBigZigZag(width, height), depth, 1, 0, 0, smoothness, invert, rect);
 
-					if (dib is DibSource)
+					if (dib is ArrayDIB)
 						return bigZigZag.ProcessStd();
 
 					return bigZigZag.ProcessRunEnds();
@@ -544,7 +545,7 @@ namespace App.Imaging
 				{
 					TextureDisplacement sineWaves = new TextureDisplacement(dib, CreateSineWaves(width, height), depth, 1, 0, 0, smoothness, invert, rect);
 
-					if (dib is DibSource)
+					if (dib is ArrayDIB)
 						return sineWaves.ProcessStd();
 
 					return sineWaves.ProcessRunEnds();
@@ -553,7 +554,7 @@ namespace App.Imaging
 				{
 					TextureDisplacement chipsAndCircles = new TextureDisplacement(dib, CreateChipsAndCircles(width, height), depth, 1, 0, 0, smoothness, invert, rect);
 
-					if (dib is DibSource)
+					if (dib is ArrayDIB)
 						return chipsAndCircles.ProcessStd();
 
 					return chipsAndCircles.ProcessRunEnds();
@@ -566,7 +567,7 @@ namespace App.Imaging
 					// degrees for COS and 45 for SIN.
 					wave.Configure(depth, BuildRamp(width, invert), BuildRamp(height, invert), width, 0, height, 0, (ImGearRipplePattern.IM_RIPPLEPATTERN_COS == pattern ? 0 : 45));
 
-					if (dib is DibSource)
+					if (dib is ArrayDIB)
 						return wave.ProcessStd();
 
 					return wave.ProcessRunEnds();
@@ -617,7 +618,7 @@ namespace App.Imaging
 			
 			int[] depths = new int[1]{16};
 			
-			DibSource texture = (DibSource) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
+			ArrayDIB texture = (ArrayDIB) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
 			ushort[] pixels = (ushort[]) texture.a;
 			
 			double rowStep = 65536.0 / height;
@@ -668,7 +669,7 @@ namespace App.Imaging
 				height++;
 			
 			int[] depths = new int[1]{16};
-			DibSource texture = (DibSource) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
+			ArrayDIB texture = (ArrayDIB) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
 			ushort[] pixels = (ushort[]) texture.a;
 			
 			// Each step is doubled so the ramp reaches full range at mid-image.
@@ -732,7 +733,7 @@ namespace App.Imaging
 			
 			int[] depths = new int[1]{16};
 			
-			DibSource texture = (DibSource) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
+			ArrayDIB texture = (ArrayDIB) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
 			ushort[] pixels = (ushort[]) texture.a;
 			
 			int stride = texture.ct();
@@ -783,7 +784,7 @@ namespace App.Imaging
 		private static ImGearDIB CreateSmallZigZag(int width, int height)
 		{
 			int[] depths = new int[1]{16};
-			DibSource texture = (DibSource) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
+			ArrayDIB texture = (ArrayDIB) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
 			((ImGearDIB) texture).Signed = false;
 
 			ImGearMosaicFillParams fill = new ImGearMosaicFillParams();

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 
@@ -100,7 +101,7 @@ namespace App.Imaging
             if (filtSizeVert <= 0)
 				return src;
 			int k, n;
-            DibSource rSrc = (DibSource)src;
+            ArrayDIB rSrc = (ArrayDIB)src;
             int srcChannelCount = rSrc.ChannelCount;
             int srcBitSize = rSrc.BitsPerChannel;
             bool srcSigned = rSrc.Signed;
@@ -110,7 +111,7 @@ namespace App.Imaging
 			// From here on, filtSizeVert holds the full padding, which is twice the requested
 			// size.
 			filtSizeVert = filtSizeVert * 2;
-			DibSource dst = new DibSource(src_width + filtSizeVert, src_height + filtSizeVert, rSrc.ColorSpace, rSrc.ChannelDepths, true);
+			ArrayDIB dst = new ArrayDIB(src_width + filtSizeVert, src_height + filtSizeVert, rSrc.ColorSpace, rSrc.ChannelDepths, true);
 			ImGearDIB.a(dst, rSrc);
 			// The step is chosen so that the last of the pad entries reaches fraction 1. A pad of
 			// 1 would divide by zero, but a doubled size is at least 2.

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 using ImageGear.Processing;
@@ -94,7 +95,7 @@ namespace App.Imaging
 				}
 				else
 				{
-					elementType = ((DibBuffer)srcdib).pixelArray.GetType().GetElementType();
+					elementType = ((ArrayDIB)srcdib).pixelArray.GetType().GetElementType();
 				}
 
 				channelCount = srcdib.ChannelCount;

@@ -1,3 +1,4 @@
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.Processing;
 
@@ -12,7 +13,7 @@ namespace App.Imaging
         int[] m_distdib;
         int m_maxOffset;
 
-        public IntPixelateFilter(DibSource srcdib, ImGearPixelateFillParams fillParams,
+        public IntPixelateFilter(ArrayDIB srcdib, ImGearPixelateFillParams fillParams,
             ImGearPixelateCellParams cellParams, ImGearPixelateBorderParams borderParams,
             int channel, int count, IImGearRectangle rect)
             : base(srcdib, fillParams, cellParams, borderParams, channel, count, rect)

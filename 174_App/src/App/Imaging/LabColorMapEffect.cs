@@ -12,7 +12,7 @@ namespace App.Imaging
 		public void RgbToLab (ColorTriple RGB, ColorTriple LAB)
 		{
 			//Convert from RGB to XYZ, then to Lab
-			RGB.j (maxValue);   // scale 0-255 to 0-1.0
+			RGB.DivideBy (maxValue);   // scale 0-255 to 0-1.0
 			// RGB to XYZ matrix; X and Z are then divided by the white-point values 0.951 and
 			// 1.089 so white maps to about 1.
 			double X= 0.431*RGB.a+0.342*RGB.b+0.178*RGB.c;
@@ -24,17 +24,17 @@ namespace App.Imaging
 			LAB.b = 500 * (LabCompand(X) - LabCompand(Y));
 			LAB.c = 200 * (LabCompand(Y) - LabCompand(Z));
 			//Normalize to 0-255
-			LAB.d (100, 256, 256);
-			LAB.k (maxValue);// scale to 0-255
+			LAB.Divide (100, 256, 256);
+			LAB.MultiplyBy (maxValue);// scale to 0-255
 			//clip to 0-255
-			LAB.a (0, halfRange, halfRange);
-			LAB.a (0, maxValue);
+			LAB.Add (0, halfRange, halfRange);
+			LAB.Clamp (0, maxValue);
 		}
 
 		public double GetLightness (ColorTriple RGB)
 		{
 			//Convert from RGB to the Lab lightness, scaled to 0-255
-			RGB.j (maxValue);   // scale 0-255 to 0-1.0
+			RGB.DivideBy (maxValue);   // scale 0-255 to 0-1.0
 			double Y= 0.222*RGB.a+0.707*RGB.b+0.071*RGB.c;
 			// Lab L runs 0..100 and is rescaled to 0..255, e.g. Y=1 gives L=100 and 255.
 			return (116 * LabCompand(Y) - 16) / 100 * 255;
@@ -51,9 +51,9 @@ namespace App.Imaging
 		{
 			//Convert from Lab to XYZ, then to RGB
 			//De-normalize to 0-255
-			LAB.b (0, halfRange, halfRange);
-			LAB.j (maxValue);
-			LAB.c (100, 256, 256);
+			LAB.Subtract (0, halfRange, halfRange);
+			LAB.DivideBy (maxValue);
+			LAB.Multiply (100, 256, 256);
 			double fy= (LAB.a+16)/116;
 			double fz= LabCompandInverse(fy);
 			double fx= LabCompandInverse(LAB.b/500+fy)*0.951;
@@ -63,9 +63,9 @@ namespace App.Imaging
 			RGB.a= 3.063*fx-1.393*fz-0.476*fy0;
 			RGB.b=-0.969*fx+1.876*fz+0.042*fy0;
 			RGB.c= 0.068*fx-0.229*fz+1.069*fy0;
-			RGB.k (maxValue);
-			RGB.a (0.5, 0.5, 0.5);
-			RGB.a (0, maxValue);
+			RGB.MultiplyBy (maxValue);
+			RGB.Add (0.5, 0.5, 0.5);
+			RGB.Clamp (0, maxValue);
 		}
 
 		private static double LabCompandInverse(double d)

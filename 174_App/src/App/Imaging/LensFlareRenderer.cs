@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 
 
@@ -12,7 +13,7 @@ namespace App.Imaging
 /// circles and rainbow rings along the line from the light point through the image centre. Each
 /// instance serves one call of Apply.
 /// </summary>
-internal class LensFlareRenderer: ImageEffectBase
+internal class LensFlareRenderer: ColorConversion.SourceRegion
 {
     /// <summary>
     /// The presets stay null until InitPresets has run, so call it before passing any of them to
@@ -33,7 +34,7 @@ internal class LensFlareRenderer: ImageEffectBase
     private double horiz_dir;
     private double verti_dir;
     private double[][] arr;
-    private DibBuffer m_dib;
+    private ArrayDIB m_dib;
     private sbyte[] m_8signedData;
     private byte[] m_8unsignedData;
     private short[] m_16signedData;
@@ -284,7 +285,7 @@ internal class LensFlareRenderer: ImageEffectBase
         m_lensFlare = lf;
         ref_x       = refPoint.X;  
         ref_y       = refPoint.Y;
-        m_dib       = (DibBuffer)im;
+        m_dib       = (ArrayDIB)im;
         half_width  = ((ImGearDIB)m_dib).Width/2;
         half_height = ((ImGearDIB)m_dib).Height/2;
         // One hundred times the half-diagonal, the length unit for every preset size. For 800x600:

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 
 namespace App.Imaging {
@@ -8,7 +9,7 @@ namespace App.Imaging {
         /// unchanged.
         /// </summary>
         public static ImageGear.Core.ImGearDIB Pixelate(ImageGear.Core.ImGearDIB dib, ImageGear.Processing.ImGearPixelateFillParams fillParams, ImageGear.Processing.ImGearPixelateCellParams cellParams, ImageGear.Processing.ImGearPixelateBorderParams borderParams, int xresolution, int yresolution, ImageGear.Core.IImGearRectangle region) {
-            DibSource dib2 = (DibSource)dib;
+            ArrayDIB dib2 = (ArrayDIB)dib;
             PixelateFilterBase pixel = null;
             switch (dib2.BitsPerChannel) {
                 case 8:
@@ -33,7 +34,7 @@ namespace App.Imaging {
         /// any other depth returns the DIB untouched.
         /// </summary>
         public static ImageGear.Core.ImGearDIB Mosaic(ImageGear.Core.ImGearDIB dib, ImageGear.Processing.ImGearMosaicFillParams fillParams, ImageGear.Processing.ImGearMosaicCellParams cellParams, ImageGear.Processing.ImGearMosaicBorderParams borderParams, ImageGear.Processing.ImGearMosaicShadowParams shadowParams, double smoothness, int channel, int count, ImageGear.Core.IImGearRectangle region) {
-            DibSource dib2 = (DibSource)dib;
+            ArrayDIB dib2 = (ArrayDIB)dib;
             MosaicBase mosaic = null;
             switch (dib2.BitsPerChannel) {
                 case 8:
@@ -93,7 +94,7 @@ namespace App.Imaging {
                 }
             }
 
-            public MosaicBase(DibSource srcdib, ImageGear.Processing.ImGearMosaicFillParams fillParams, ImageGear.Processing.ImGearMosaicCellParams cellParams, ImageGear.Processing.ImGearMosaicBorderParams borderParams, ImageGear.Processing.ImGearMosaicShadowParams shadowParams, double smoothness, int channel, int count, ImageGear.Core.IImGearRectangle rect)
+            public MosaicBase(ArrayDIB srcdib, ImageGear.Processing.ImGearMosaicFillParams fillParams, ImageGear.Processing.ImGearMosaicCellParams cellParams, ImageGear.Processing.ImGearMosaicBorderParams borderParams, ImageGear.Processing.ImGearMosaicShadowParams shadowParams, double smoothness, int channel, int count, ImageGear.Core.IImGearRectangle rect)
                 : base(srcdib, fillParams, cellParams, borderParams, shadowParams, channel, count, rect) {
                 cellWidth = 20.0;
                 cellHeight = 1.0;
@@ -473,7 +474,7 @@ namespace App.Imaging {
         internal class MosaicFilter8 : MosaicBase {
             private byte[] pixels;
 
-            public MosaicFilter8(DibSource srcdib, ImageGear.Processing.ImGearMosaicFillParams fillParams, ImageGear.Processing.ImGearMosaicCellParams cellParams, ImageGear.Processing.ImGearMosaicBorderParams borderParams, ImageGear.Processing.ImGearMosaicShadowParams shadowParams, double smoothness, int channel, int count, ImageGear.Core.IImGearRectangle rect)
+            public MosaicFilter8(ArrayDIB srcdib, ImageGear.Processing.ImGearMosaicFillParams fillParams, ImageGear.Processing.ImGearMosaicCellParams cellParams, ImageGear.Processing.ImGearMosaicBorderParams borderParams, ImageGear.Processing.ImGearMosaicShadowParams shadowParams, double smoothness, int channel, int count, ImageGear.Core.IImGearRectangle rect)
                 : base(srcdib, fillParams, cellParams, borderParams, shadowParams, smoothness, channel, count, rect) {
                 pixels = (byte[])srcdib.Pixels;
             }
@@ -573,7 +574,7 @@ namespace App.Imaging {
         internal class MosaicFilter16 : MosaicBase {
             private short[] pixels;
 
-            public MosaicFilter16(DibSource srcdib, ImageGear.Processing.ImGearMosaicFillParams fillParams, ImageGear.Processing.ImGearMosaicCellParams cellParams, ImageGear.Processing.ImGearMosaicBorderParams borderParams, ImageGear.Processing.ImGearMosaicShadowParams shadowParams, double smoothness, int channel, int count, ImageGear.Core.IImGearRectangle rect)
+            public MosaicFilter16(ArrayDIB srcdib, ImageGear.Processing.ImGearMosaicFillParams fillParams, ImageGear.Processing.ImGearMosaicCellParams cellParams, ImageGear.Processing.ImGearMosaicBorderParams borderParams, ImageGear.Processing.ImGearMosaicShadowParams shadowParams, double smoothness, int channel, int count, ImageGear.Core.IImGearRectangle rect)
                 : base(srcdib, fillParams, cellParams, borderParams, shadowParams, smoothness, channel, count, rect) {
                 pixels = (short[])srcdib.Pixels;
             }
@@ -674,7 +675,7 @@ namespace App.Imaging {
         internal class MosaicFilter32 : MosaicBase {
             private int[] pixels;
 
-            public MosaicFilter32(DibSource srcdib, ImageGear.Processing.ImGearMosaicFillParams fillParams, ImageGear.Processing.ImGearMosaicCellParams cellParams, ImageGear.Processing.ImGearMosaicBorderParams borderParams, ImageGear.Processing.ImGearMosaicShadowParams shadowParams, double smoothness, int channel, int count, ImageGear.Core.IImGearRectangle rect)
+            public MosaicFilter32(ArrayDIB srcdib, ImageGear.Processing.ImGearMosaicFillParams fillParams, ImageGear.Processing.ImGearMosaicCellParams cellParams, ImageGear.Processing.ImGearMosaicBorderParams borderParams, ImageGear.Processing.ImGearMosaicShadowParams shadowParams, double smoothness, int channel, int count, ImageGear.Core.IImGearRectangle rect)
                 : base(srcdib, fillParams, cellParams, borderParams, shadowParams, smoothness, channel, count, rect) {
                 pixels = (int[])srcdib.Pixels;
             }

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using BagOperations;
 using ImageGear.Core;
@@ -9,15 +10,15 @@ namespace App.Imaging
     /// Common setup for mosaic filters: fills in default parameter objects and clamps cell size and
     /// channel range.
     /// </summary>
-    class MosaicFilterBase : RegionFilterBase
+    class MosaicFilterBase : ColorConversion.ChannelStatistics
     {
         protected ImGearMosaicFillParams FillParams;
         protected ImGearMosaicCellParams CellParams;
         protected ImGearMosaicBorderParams BorderParams;
         protected ImGearMosaicShadowParams ShadowParams;
-        protected DibSource SourceDib;
+        protected ArrayDIB SourceDib;
         protected Random RandomSource;
-        public MosaicFilterBase(DibSource srcdib, ImGearMosaicFillParams fillParams,
+        public MosaicFilterBase(ArrayDIB srcdib, ImGearMosaicFillParams fillParams,
             ImGearMosaicCellParams cellParams, ImGearMosaicBorderParams borderParams,
             ImGearMosaicShadowParams shadowParams, int channel, int count, IImGearRectangle rect)
             : base(srcdib, channel, count, rect)
@@ -53,12 +54,12 @@ namespace App.Imaging
                 FillParams.Color = new ImGearPixel(srcdib.ChannelCount, srcdib.BitsPerChannel);
 
             // In case the user asks for more channels than are there
-            if (BorderParams.Color.ChannelCount <= m_stopChannel)
-                m_stopChannel = BorderParams.Color.ChannelCount - 1;
-            // After both checks m_stopChannel is under the channel count of each colour, so
+            if (BorderParams.Color.ChannelCount <= LastChannel)
+                LastChannel = BorderParams.Color.ChannelCount - 1;
+            // After both checks LastChannel is under the channel count of each colour, so
             // indexing either colour stays in range.
-            if (FillParams.Color.ChannelCount <= m_stopChannel)
-                m_stopChannel = FillParams.Color.ChannelCount - 1;
+            if (FillParams.Color.ChannelCount <= LastChannel)
+                LastChannel = FillParams.Color.ChannelCount - 1;
 
 
 

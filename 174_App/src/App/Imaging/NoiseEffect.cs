@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 using BagOperations;
@@ -13,7 +14,7 @@ namespace App.Imaging
 ///@implements ("Diffusion kernel.Background colour")
 ///@implements ("Diffusion kernel.ApplyInRectangle")
 ///</summary>
-internal class NoiseEffect : ImageEffectBase
+internal class NoiseEffect : ColorConversion.SourceRegion
    {
    /// <summary>
    /// Offsets sampled uniformly per pixel, built the same way as GaussianNoiseTable but scaled to
@@ -27,7 +28,7 @@ internal class NoiseEffect : ImageEffectBase
    int saturationFactor;
    int contrastFactor;
    int lineContrastFactor;
-   DibSource dibSource;
+   ArrayDIB dibSource;
    int[] background = new int[3];
    Random random;
    int maxValue, minValue;
@@ -37,7 +38,7 @@ internal class NoiseEffect : ImageEffectBase
    public NoiseEffect(ImGearDIB dib, Double saturation, Double deviation, Double imageContrast, Double lineContrast,
              int lineDensity, Double[] rgbBkcolor, IImGearRectangle rect) : base(dib, rect)
       {
-      this.dibSource = (DibSource)dib;
+      this.dibSource = (ArrayDIB)dib;
       if(deviation < 0.0)
          { deviation = 0.0; }
       this.saturationFactor = (int)(saturation * 256.0);
@@ -80,7 +81,7 @@ internal class NoiseEffect : ImageEffectBase
       this.random = new Random();
       // One flag per column of the working rectangle; a set flag draws a line streak in that
       // column.
-      this.lineMask = new bool[base.c];
+      this.lineMask = new bool[base.Width];
 
       // Background colour components run 0..1 and are scaled to channel levels; each is added to
       // the matching channel.
@@ -100,9 +101,9 @@ internal class NoiseEffect : ImageEffectBase
          for(int column = 0; ; )
             {
             // Steps forward by a random gap from 1 up to the spacing, so the loop always ends once
-            // column passes base.e.
+            // column passes base.Right.
             column += this.random.Next() % (this.random.Next() % lineDensity + 1) + 1;
-            if(column > base.e)
+            if(column > base.Right)
                { break; }
             this.lineMask[column] = true;
             }
@@ -127,9 +128,9 @@ internal class NoiseEffect : ImageEffectBase
       if(family == ImGearColorSpaceIDs.LINEAR_LAB)
          {
          if(this.dibSource.BitsPerChannel == 16)
-            { wordPixels = new ushort[base.c * 3]; }
+            { wordPixels = new ushort[base.Width * 3]; }
          else
-            { bytePixels = new byte[base.c * 3]; }
+            { bytePixels = new byte[base.Width * 3]; }
          colorChannels = 3;
          } 
       else
@@ -138,23 +139,23 @@ internal class NoiseEffect : ImageEffectBase
          colorChannels = this.dibSource.ColorSpace.ColorChannelCount;
          }
 
-      for(row = base.b; row <= base.f; row++)
+      for(row = base.Top; row <= base.Bottom; row++)
          {
          // Start of the rectangle's first pixel within row row of the pixel array.
-         offset = dibSource.q(row) + base.a * dibSource.ChannelCount;
+         offset = dibSource.q(row) + base.Left * dibSource.ChannelCount;
          
          if(bytePixels != null)
             {
-            BytePixelPacker.c((byte[])dibSource.a, offset, bytePixels, dibSource.ChannelCount, base.c);
+            BytePixelPacker.c((byte[])dibSource.a, offset, bytePixels, dibSource.ChannelCount, base.Width);
             // The temporary row is packed, so its stride equals its channel count.
             ProcessPixels(bytePixels, 0, colorChannels, colorChannels);
-            BytePixelPacker.a(bytePixels, (byte[])dibSource.a, offset, dibSource.ChannelCount, base.c);
+            BytePixelPacker.a(bytePixels, (byte[])dibSource.a, offset, dibSource.ChannelCount, base.Width);
             }
          else if(wordPixels != null)
             {
-            RgbUShortAccess.a((ushort[])dibSource.a, offset, wordPixels, dibSource.ChannelCount, base.c);
+            RgbUShortAccess.a((ushort[])dibSource.a, offset, wordPixels, dibSource.ChannelCount, base.Width);
             ProcessPixels(wordPixels, 0, colorChannels, colorChannels);
-            RgbUShortAccess.a(wordPixels, (ushort[])dibSource.a, offset, dibSource.ChannelCount, base.c);
+            RgbUShortAccess.a(wordPixels, (ushort[])dibSource.a, offset, dibSource.ChannelCount, base.Width);
             }
          else
             {
@@ -206,7 +207,7 @@ internal class NoiseEffect : ImageEffectBase
       int lineLevel = lineContrastFactor * maxValue;
       int lineWeight = 256 - lineContrastFactor;
 
-      for(column = base.a; column <= base.e; column++)
+      for(column = base.Left; column <= base.Right; column++)
          {
          noise = this.noiseTable[this.random.Next(tableSize)];
 
@@ -249,7 +250,7 @@ internal class NoiseEffect : ImageEffectBase
       int lineLevel = lineContrastFactor * maxValue;
       int lineWeight = 256 - lineContrastFactor;
 
-      for(column = base.a; column <= base.e; column++)
+      for(column = base.Left; column <= base.Right; column++)
          {
          // One noise value per pixel, shared by its channels, so the noise adds brightness without
          // changing hue.
@@ -290,7 +291,7 @@ internal class NoiseEffect : ImageEffectBase
       int lineLevel = lineContrastFactor * maxValue;
       int lineWeight = 256 - lineContrastFactor;
 
-      for(column = base.a; column <= base.e; column++)
+      for(column = base.Left; column <= base.Right; column++)
          {
          noise = this.noiseTable[this.random.Next(tableSize)];
 
@@ -329,7 +330,7 @@ internal class NoiseEffect : ImageEffectBase
       int lineLevel = lineContrastFactor * maxValue;
       int lineWeight = 256 - lineContrastFactor;
 
-      for(column = base.a; column <= base.e; column++)
+      for(column = base.Left; column <= base.Right; column++)
          {
          noise = this.noiseTable[this.random.Next(tableSize)];
 
@@ -367,7 +368,7 @@ internal class NoiseEffect : ImageEffectBase
       Int64 lineLevel = this.lineContrastFactor * this.maxLevel;
       Int64 lineWeight = 256 - lineContrastFactor;
 
-      for(column = base.a; column <= base.e; column++)
+      for(column = base.Left; column <= base.Right; column++)
          {
          noise = this.noiseTable[this.random.Next(tableSize)];
 
@@ -407,7 +408,7 @@ internal class NoiseEffect : ImageEffectBase
       Int64 lineLevel = lineContrastFactor * this.maxLevel;
       Int64 lineWeight = 256 - lineContrastFactor;
 
-      for(column = base.a; column <= base.e; column++)
+      for(column = base.Left; column <= base.Right; column++)
          {
          noise = this.noiseTable[this.random.Next(tableSize)];
 

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 
@@ -50,7 +51,7 @@ internal class RandomDisplacementEffect : CoordinateRemapEffect
       RandomDisplacementEffect effect = new RandomDisplacementEffect(dib, diffusionHor, diffusionVert, smoothness, rect);
       // Typed DIBs are remapped pixel by pixel; anything else is treated as a run-length binary
       // bitmap.
-      if(dib is DibSource)
+      if(dib is ArrayDIB)
          {
          return effect.ProcessStd();
          }

@@ -1,3 +1,4 @@
+using App.Metadata;
 namespace App.Imaging
 {
 	using System;
@@ -261,15 +262,15 @@ namespace App.Imaging
 				{
 					case 8:
 						tempPixel8 = (byte[])tempPixel.ValuesUnsafe;
-						colorValues8 = (byte[])((DibSource)dib).ValuesUnsafe;
+						colorValues8 = (byte[])((ArrayDIB)dib).ValuesUnsafe;
 						break;
 					case 16:
 						tempPixel16 = (short[])tempPixel.ValuesUnsafe;
-						colorValues16 = (short[])((DibSource)dib).ValuesUnsafe;
+						colorValues16 = (short[])((ArrayDIB)dib).ValuesUnsafe;
 						break;
 					case 32:
 						tempPixel32 = (int[])tempPixel.ValuesUnsafe;
-						colorValues32 = (int[])((DibSource)dib).ValuesUnsafe;
+						colorValues32 = (int[])((ArrayDIB)dib).ValuesUnsafe;
 						break;
 				}
 			}
@@ -278,15 +279,15 @@ namespace App.Imaging
 			{
 				int channelCount = dib.ChannelCount;
 
-				if (dib is BinaryBitmap)
+				if (dib is RunLengthDib)
 				{
 					// For bitonal DIBs only channel 0 is set, from the bit at (i, j).
-					tempPixel[0] = ((BinaryBitmap)dib).Pixel[i, j];
+					tempPixel[0] = ((RunLengthDib)dib).Pixel[i, j];
 				}
 				else
 				{
 					// Index[j] is the row offset; each pixel takes channelCount values from there.
-					int pos = ((DibSource)dib).Index[j] + i * channelCount;
+					int pos = ((ArrayDIB)dib).Index[j] + i * channelCount;
 					switch (dib.BitsPerChannel)
 					{
 						case 8:
@@ -341,7 +342,7 @@ namespace App.Imaging
 			int width = x.right - x.left + 1;
 			int height = x.bottom - x.top + 1;
 			// The full-page mask is cut down to the region's bounding box, offset by left and top.
-			BinaryBitmap bitmap = ImGearROIMask.CreateBitmap(width, height, mask, x.left, x.top);
+			RunLengthDib bitmap = ImGearROIMask.CreateBitmap(width, height, mask, x.left, x.top);
 
 			return new ImGearROIMask(x.left, x.top, ImGearRasterPage.CreateFromDIB(bitmap));
 		}

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 
 using ImageGear.Core;
@@ -10,7 +11,7 @@ namespace App.Imaging
 	/// displacement. The copies are summed over a rolling window of displacement + 1 accumulator
 	/// rows.
 	/// </summary>
-	class RowKernelFilter : ImageEffectBase
+	class RowKernelFilter : ColorConversion.SourceRegion
 	{
 	ImGearDIB dib;
 	int displacement;
@@ -21,12 +22,12 @@ namespace App.Imaging
 	{
 		this.dib = dib;
 		this.displacement = displacement;
-		Type elementType = ((DibSource)dib).a.GetType().GetElementType();
+		Type elementType = ((ArrayDIB)dib).a.GetType().GetElementType();
 		accumulator = new ScanlineBuffer();
-		accumulator.Initialize(base.c, this.displacement + 1, 0, elementType, dib.ChannelCount);
+		accumulator.Initialize(base.Width, this.displacement + 1, 0, elementType, dib.ChannelCount);
 		accumulator.ClearAllRows();
 		sourceRow = new ScanlineBuffer();
-		sourceRow.Initialize(base.c, 1, accumulator.rows.Length / 2, elementType, dib.ChannelCount);
+		sourceRow.Initialize(base.Width, 1, accumulator.rows.Length / 2, elementType, dib.ChannelCount);
 	}
 
 	/// <summary>
@@ -122,10 +123,10 @@ namespace App.Imaging
 		if(displacement < 1)
 			return;
 		int row, sourceIndex;
-		ImGearPixelArray output = dib.GetRowCopy(base.a, 0, base.c);
+		ImGearPixelArray output = dib.GetRowCopy(base.Left, 0, base.Width);
 		int rowCount = accumulator.rows.Length;
 		int channels = dib.ChannelCount;
-		sourceRow.LoadRow(dib, base.a, 0);
+		sourceRow.LoadRow(dib, base.Left, 0);
 		int half = accumulator.rows.Length / 2;
 		row = 0;
 		sourceIndex = half;
@@ -135,25 +136,25 @@ namespace App.Imaging
 		{
 			if(sourceIndex >= rowCount)
 				sourceIndex = 0;
-			sourceRow.LoadRow(dib, base.a, sourceIndex);
-			AddQuarter(accumulator.rows[row], 0, sourceRow.rows[0], 0, base.c);
+			sourceRow.LoadRow(dib, base.Left, sourceIndex);
+			AddQuarter(accumulator.rows[row], 0, sourceRow.rows[0], 0, base.Width);
 			// The second add reads the source starting displacement pixels further along, so the
 			// shifted copy is added in.
-			AddQuarter(accumulator.rows[row], 0, sourceRow.rows[0], displacement * channels, base.c);
+			AddQuarter(accumulator.rows[row], 0, sourceRow.rows[0], displacement * channels, base.Width);
 			row++;
 			sourceIndex++;
 		}
-		for(row = base.b; row <= f; row++)
+		for(row = base.Top; row <= f; row++)
 		{
 			// Near the bottom no new row is loaded, so the last loaded row is reused.
 			if(row + half <= f)
-				sourceRow.LoadRow(dib, base.a, row + half);
-			AddQuarter(accumulator.rows[0], 0, sourceRow.rows[0], 0, base.c);
-			AddQuarter(accumulator.rows[0], 0, sourceRow.rows[0], displacement * channels, base.c);
-			AddQuarter(accumulator.rows[rowCount - 1], 0, sourceRow.rows[0], 0, base.c);
-			AddQuarter(accumulator.rows[rowCount - 1], 0, sourceRow.rows[0], displacement * channels, base.c);
-			Array.Copy(accumulator.rows[0], 0, output.a, 0, base.c * dib.ChannelCount);
-			dib.UpdateRowFrom(base.a, row, output);
+				sourceRow.LoadRow(dib, base.Left, row + half);
+			AddQuarter(accumulator.rows[0], 0, sourceRow.rows[0], 0, base.Width);
+			AddQuarter(accumulator.rows[0], 0, sourceRow.rows[0], displacement * channels, base.Width);
+			AddQuarter(accumulator.rows[rowCount - 1], 0, sourceRow.rows[0], 0, base.Width);
+			AddQuarter(accumulator.rows[rowCount - 1], 0, sourceRow.rows[0], displacement * channels, base.Width);
+			Array.Copy(accumulator.rows[0], 0, output.a, 0, base.Width * dib.ChannelCount);
+			dib.UpdateRowFrom(base.Left, row, output);
 			// After the front row is written out, it is cleared and rotated so it can accumulate
 			// the row displacement + 1 ahead.
 			accumulator.ClearRow(0);

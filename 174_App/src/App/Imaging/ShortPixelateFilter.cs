@@ -1,3 +1,4 @@
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.Processing;
 
@@ -12,7 +13,7 @@ namespace App.Imaging
         short[] m_distdib;
         int m_maxOffset;
 
-        public ShortPixelateFilter(DibSource srcdib, ImGearPixelateFillParams fillParams,
+        public ShortPixelateFilter(ArrayDIB srcdib, ImGearPixelateFillParams fillParams,
             ImGearPixelateCellParams cellParams, ImGearPixelateBorderParams borderParams,
             int channel, int count, IImGearRectangle rect)
             : base(srcdib, fillParams, cellParams, borderParams, channel, count, rect)

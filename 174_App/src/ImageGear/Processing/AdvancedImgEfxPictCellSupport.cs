@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 using ImageGear.Processing;
@@ -70,7 +71,7 @@ namespace App.Imaging
 		protected HistogramNode MinSentinel;
 		protected HistogramNode MaxSentinel;
 
-		public HistogramBase(DibSource dib)
+		public HistogramBase(ArrayDIB dib)
 		{
 			// The table needs 256 slots for 8-bit channels and 65536 otherwise, which covers every
 			// byte or ushort value and every shifted signed value.
@@ -193,7 +194,7 @@ namespace App.Imaging
 		private byte[] output;
 		private byte[] source;
 
-		public ByteHistogram(DibSource dib) : base(dib)
+		public ByteHistogram(ArrayDIB dib) : base(dib)
 		{
 			output = (byte[])dib.a;
 		}
@@ -221,7 +222,7 @@ namespace App.Imaging
 		private sbyte[] output;
 		private sbyte[] source;
 
-		public SByteHistogram(DibSource dib) : base(dib)
+		public SByteHistogram(ArrayDIB dib) : base(dib)
 		{
 			output = (sbyte[])dib.a;
 		}
@@ -248,7 +249,7 @@ namespace App.Imaging
 		private ushort[] output;
 		private ushort[] source;
 
-		public UShortHistogram(DibSource dib) : base(dib)
+		public UShortHistogram(ArrayDIB dib) : base(dib)
 		{
 			output = (ushort[])dib.a;
 		}
@@ -274,7 +275,7 @@ namespace App.Imaging
 		private short[] output;
 		private short[] source;
 
-		public ShortHistogram(DibSource dib) : base(dib)
+		public ShortHistogram(ArrayDIB dib) : base(dib)
 		{
 			output = (short[])dib.a;
 		}
@@ -302,15 +303,15 @@ namespace App.Imaging
 	/// window. Coordinates outside the rectangle are clamped, so edge samples are counted several
 	/// times.
 	/// </summary>
-	internal class MedianFilter : BagOperations.ImageEffectBase
+	internal class MedianFilter : ColorConversion.SourceRegion
     {
-        private DibSource targetDib;
+        private ArrayDIB targetDib;
         private HistogramBase histogram;
         private int windowSize;
 
         public MedianFilter(ImGearDIB dib, int brushSize, IImGearRectangle rect) : base(dib, rect)
         {
-            targetDib = (DibSource)dib;
+            targetDib = (ArrayDIB)dib;
             windowSize = brushSize;
             if (!targetDib.Signed)
             {
@@ -358,25 +359,25 @@ namespace App.Imaging
                     histogram.Reset();
                     int top = -half + 1 + row;
                     int bottom = half + row;
-                    int left = -half + 1 + base.a;
-                    int right = half + base.a;
-                    for (int column = base.a; column <= e; ++column)
+                    int left = -half + 1 + base.Left;
+                    int right = half + base.Left;
+                    for (int column = base.Left; column <= e; ++column)
                     {
                         // After the first column the window slides by one. The column that just
                         // left is removed and the new right column is added, both clamped to the
                         // rectangle.
-                        int removedColumn = left <= base.a ? base.a : left - 1;
+                        int removedColumn = left <= base.Left ? base.Left : left - 1;
                         int addedColumn = right > e ? e : right;
                         for (int y = top; y <= bottom; ++y)
                         {
                             int clampedRow = y < b ? b : (y > f ? f : y);
                             // The first column of each row fills the whole window from scratch
                             // after Reset.
-                            if (column == base.a)
+                            if (column == base.Left)
                             {
                                 for (int x = left; x <= right; ++x)
                                 {
-                                    int clampedColumn = x < base.a ? base.a : (x > e ? e : x);
+                                    int clampedColumn = x < base.Left ? base.Left : (x > e ? e : x);
                                     histogram.Add(clampedRow * stride + clampedColumn * channels + channel);
                                 }
                             }

@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Core;
 using App.Imaging;
@@ -2112,8 +2113,8 @@ namespace ImageGear.Processing
             {
                 ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
             }
-            // A missing texture, or one held as a BinaryBitmap, is rejected as an invalid format.
-            if ((texture == null) || (texture.DIB is BinaryBitmap))
+            // A missing texture, or one held as a RunLengthDib, is rejected as an invalid format.
+            if ((texture == null) || (texture.DIB is RunLengthDib))
             {
                 ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
             }

@@ -1,3 +1,4 @@
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.Processing;
 using App.Imaging;
@@ -60,7 +61,7 @@ namespace ImageGear.Processing
 				return false;
 			}
 			// A binary bitmap is refused even when its colour space passes the simple check.
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}	    
@@ -76,7 +77,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 		        return false;	        
 		    }
@@ -92,7 +93,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 		    {
 		        return false;
 		    }
@@ -108,7 +109,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 		    {
 		        return false;
 		    }	    
@@ -134,7 +135,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 		    {
 		        return false;
 		    }	    
@@ -157,7 +158,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}	    
@@ -182,7 +183,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}	    
@@ -206,7 +207,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 		    {
 		        return false;
 		    }	    
@@ -223,7 +224,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}	    
@@ -247,7 +248,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}
@@ -273,7 +274,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}
@@ -293,7 +294,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 		    {
 		        return false;
 		    }	    
@@ -309,7 +310,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}
@@ -325,7 +326,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}	    
@@ -349,7 +350,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}	    
@@ -373,7 +374,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}	    
@@ -391,7 +392,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}	    
@@ -401,7 +402,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (previewPage.DIB is BinaryBitmap)
+			if (previewPage.DIB is RunLengthDib)
 			{
 				return false;
 			}	    
@@ -417,7 +418,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB is BinaryBitmap)
+			if (page.DIB is RunLengthDib)
 			{
 				return false;
 			}
@@ -436,7 +437,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}        
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -458,7 +459,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}        
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -492,7 +493,7 @@ namespace ImageGear.Processing
 				return false;
 			}
 			ImGearDIB dib = page.DIB;
-			if (!(dib is DibSource))
+			if (!(dib is ArrayDIB))
 			{
 				return false;
 			}
@@ -553,7 +554,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -570,7 +571,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -591,12 +592,12 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
 			// The final decision on the DIB is left to EdgeDetectionSupport once the DIB is known
-			// to be a DibSource.
+			// to be a ArrayDIB.
 			return EdgeDetectionSupport.IsSupported(page.DIB);
         }        
 
@@ -610,7 +611,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -627,7 +628,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -656,7 +657,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}        
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -677,7 +678,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}        
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -699,7 +700,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}        
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -716,7 +717,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}        
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}
@@ -752,7 +753,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}        
-			if (!(page.DIB is DibSource))
+			if (!(page.DIB is ArrayDIB))
 			{
 				return false;
 			}

@@ -1,13 +1,14 @@
+using App.Metadata;
 namespace App.Core
 {
     /// <summary>
     /// Packs variable-length codes MSB-first into pendingByte; bitsLeft counts free low-order bits,
     /// 8 meaning the byte is empty.
     /// </summary>
-    internal abstract class BilevelEncoderBase : c.IEncoder
+    internal abstract class BilevelEncoderBase : Codecs.IFaxEncoder
     {
         #region Constructor
-        public BilevelEncoderBase(TiffCodecs.ByteStream stream, bool bitsReversed, bool invertPixels, int RasterLength)
+        public BilevelEncoderBase(EndianStream stream, bool bitsReversed, bool invertPixels, int RasterLength)
         {
             this.outputStream = stream;
             this.bitsReversed = bitsReversed;
@@ -31,7 +32,7 @@ namespace App.Core
             // Bit reversal is applied per finished byte, so the packing logic always works
             // MSB-first regardless of output order.
             if (this.bitsReversed)
-                this.outputStream.c(c.BitReverseTable.a[this.pendingByte]);
+                this.outputStream.c(App.Metadata.ByteTranslation.a[this.pendingByte]);
             else
                 this.outputStream.c(this.pendingByte);
 
@@ -208,13 +209,13 @@ namespace App.Core
 
         protected bool bitsReversed;
         protected bool invertPixels;
-        protected TiffCodecs.ByteStream outputStream;
+        protected EndianStream outputStream;
         protected byte pendingByte;
         protected byte bitsLeft;
         protected int[] invertBuffer;
         public abstract void StartEncoding();
         public abstract void FinishEncoding(bool writeRTC);
         public abstract void FinishEncoding();
-        public abstract void EncodeAndWriteRow(TiffCodecs.ByteStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip);
+        public abstract void EncodeAndWriteRow(EndianStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip);
     }
 }

@@ -5,7 +5,8 @@ using global::ImageGear.Core;
 using global::ImageGear.Formats;
 
 using global::TiffCodecs;
-using global::c;
+using Codecs;
+using App.Metadata;
 
 namespace App.Core
 {
@@ -20,7 +21,7 @@ namespace App.Core
 /// This codec reads the metadata in the BMP header into
 /// metadata fields in the ImGearRasterPage.
 /// </summary>
-internal partial class BmpFormat : FormatHandlerBase
+internal partial class BmpFormat : RasterFormatBase
 {
 public BmpFormat()
 {
@@ -34,7 +35,7 @@ public BmpFormat()
 // <param name="stream"> Stream to the BMP file.</param>
 // <returns> true if the header information for a BMP file is present,
 //          otherwise false.</returns>
-public override bool CanBeDetected(ByteStream stream)
+public override bool CanBeDetected(EndianStream stream)
 {
 	if (!stream.CheckLength(4))
 		return false;
@@ -68,7 +69,7 @@ public override bool CanBeDetected(ByteStream stream)
 // <param name="stream"> Stream to the BMP file.</param>
 // <param name="frmtOptions"> Ignored for this format.</param>
 // <returns> Number of pages in the BMP file.</returns>
-public override int GetPageCount(ByteStream stream, __n5feceb66ffc86f38d952786c frmtOptions)
+public override int GetPageCount(EndianStream stream, FormatOptions frmtOptions)
 {
 	int PageCount = 1;
 
@@ -136,7 +137,7 @@ private static int ComputeRowWidth(int width, int bitsPerPixel)
 // </summary>
 // <param name="header"> Decoded BMP header</param>
 // <returns> The new raster page</returns>
-public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 header)
+public override ImGearRasterPage CreatePage(FormatInfoBase header)
 {
 	int hei = 0;
 	int wid = 0;
@@ -310,14 +311,14 @@ public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 header)
 	}
 
 	((ImGearPage)imPage).DIB.ImageResolution = res;
-	((ImGearPage)imPage).Metadata.Child = ((__n4e07408562bedb8b60ce05c1)header2).a();
+	((ImGearPage)imPage).Metadata.Child = ((FormatInfoBase)header2).a();
 
 	return imPage;
 }
 
 // Reads the color table, ordered blue, green, red (and reserved when present).
 // Entries that the file doesn't hold are set to black.
-private ImGearRGBQuad[] ReadPalette(ByteStream stream, int bitCount, int colorsUsed, bool hasReserved)
+private ImGearRGBQuad[] ReadPalette(EndianStream stream, int bitCount, int colorsUsed, bool hasReserved)
 {
 	int paletteSize = RasterMath.n(bitCount);
 	int missingEntries = 0;
@@ -370,7 +371,7 @@ private ImGearRGBQuad[] ReadPalette(ByteStream stream, int bitCount, int colorsU
 }
 
 // Reads a BITMAPINFOHEADER (or a V4/V5 header), the bit field masks and the color table.
-public void ReadInfoHeader(ByteStream stream, BmpPageHeader header, int headerSize, out ImGearRGBQuad[] clrTab, BmpFormatOptions frameOptions, bool readMetaData)
+public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int headerSize, out ImGearRGBQuad[] clrTab, BmpFormatOptions frameOptions, bool readMetaData)
 {
 	long headerStart = stream.Position;
 	clrTab = null;
@@ -522,7 +523,7 @@ public void ReadInfoHeader(ByteStream stream, BmpPageHeader header, int headerSi
 	clrTab = this.ReadPalette(stream, header.bmi.biBitCount, header.bmi.biClrUsed, true);
 }
 
-public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ByteStream stream, int pageNum, bool readMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, FormatOptions frmtOptions)
 {
 	BmpPageHeader header = new BmpPageHeader();
 	BmpFormatOptions frameOptions = (BmpFormatOptions)frmtOptions;
@@ -769,7 +770,7 @@ public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ByteStream stream, int 
 }
 
 // Seeks to the pixel data of the page and runs the decoder chosen by CreatePage.
-public override void DecodePixels(ImGearRasterPage page, ByteStream stream, __n4e07408562bedb8b60ce05c1 header)
+public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
 {
 	BmpPageHeader frameOptions = (BmpPageHeader)header;
 
@@ -779,7 +780,7 @@ public override void DecodePixels(ImGearRasterPage page, ByteStream stream, __n4
 	frameOptions.Decoder(page, stream, frameOptions);
 }
 
-private void NewDecode1(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+private void NewDecode1(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
 	DibRowWriter dib = (DibRowWriter)((ImGearPage)page).DIB;
 
@@ -816,7 +817,7 @@ private void NewDecode1(ImGearRasterPage page, ByteStream stream, BmpPageHeader 
 }
 
 
-private void NewDecode4(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+private void NewDecode4(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
 	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
 	int span = ComputeRowWidth(dib.Width, 4);
@@ -837,7 +838,7 @@ private void NewDecode4(ImGearRasterPage page, ByteStream stream, BmpPageHeader 
 }
 
 
-private void NewDecode8(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+private void NewDecode8(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
 	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
 
@@ -862,7 +863,7 @@ private void NewDecode8(ImGearRasterPage page, ByteStream stream, BmpPageHeader 
 }
 
 
-private void NewDecodeRGB24(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+private void NewDecodeRGB24(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
 	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
 	int span = ComputeRowWidth(dib.Width, 24);
@@ -893,7 +894,7 @@ private void NewDecodeRGB24(ImGearRasterPage page, ByteStream stream, BmpPageHea
 }
 
 
-private void NewDecodeRGB32(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+private void NewDecodeRGB32(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
 	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
 
@@ -915,14 +916,14 @@ private void NewDecodeRGB32(ImGearRasterPage page, ByteStream stream, BmpPageHea
 }
 
 
-private void NewDecodeGray16(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+private void NewDecodeGray16(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
 	// The custom 12-bit gray format is not supported.
 	ImGearException.ThrowError(ImGearErrorCodes.ErrNotSupported, "Custom 12-bit gray BMP format is not supported.");
 }
 
 
-private void NewDecodeRGB16(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+private void NewDecodeRGB16(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
 	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
 	int span = ComputeRowWidth(dib.Width, 16);
@@ -953,7 +954,7 @@ private void NewDecodeRGB16(ImGearRasterPage page, ByteStream stream, BmpPageHea
 }
 
 
-private void NewDecodeRGB32Bitfields(ImGearRasterPage page, ByteStream stream, BmpPageHeader header)
+private void NewDecodeRGB32Bitfields(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
 	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
 	int span = ComputeRowWidth(dib.Width, 32);
@@ -985,7 +986,7 @@ private void NewDecodeRGB32Bitfields(ImGearRasterPage page, ByteStream stream, B
 }
 
 
-private void DecodeRLE8(ImGearRasterPage page, ByteStream Stream, BmpPageHeader header)
+private void DecodeRLE8(ImGearRasterPage page, EndianStream Stream, BmpPageHeader header)
 {
 	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
 	int width = ComputeRowWidth(dib.Width, 8);
@@ -1016,7 +1017,7 @@ private void DecodeRLE8(ImGearRasterPage page, ByteStream Stream, BmpPageHeader 
 
 }
 
-private void DecodeRLE4(ImGearRasterPage page, ByteStream Stream, BmpPageHeader header)
+private void DecodeRLE4(ImGearRasterPage page, EndianStream Stream, BmpPageHeader header)
 {
 	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
 	Rle4Decoder state = new Rle4Decoder();
@@ -1072,7 +1073,7 @@ private int CountMaskBits(int mask)
 // Writes a color table to the stream, ordered blue, green, red
 // (and reserved when rev is set).
 // </summary>
-private void WritePalette(ImGearRGBQuad[] clrTab, ByteStream stream, bool rev)
+private void WritePalette(ImGearRGBQuad[] clrTab, EndianStream stream, bool rev)
 {
 	if (clrTab == null)
 		return;
@@ -1166,7 +1167,7 @@ public BmpMetadataValues ReadBmpMetadata(ImGearRasterPage page, ImGearMetadataFo
 }
 
 // Converts a row of packed pixels into the output buffer and writes it.
-private void EncodePackedRow(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+private void EncodePackedRow(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
 	ImGearArrayRef lineArrayRef;
 	ImGearDIB dib = ((ImGearPage)page).DIB;
@@ -1177,7 +1178,7 @@ private void EncodePackedRow(ImGearRasterPage page, ByteStream stream, ColorConv
 }
 
 // Converts a row of pixels to palette indexes in the output buffer and writes it.
-private void EncodePaletteRow(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+private void EncodePaletteRow(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
 	ImGearArrayRef lineArrayRef;
 
@@ -1189,7 +1190,7 @@ private void EncodePaletteRow(ImGearRasterPage page, ByteStream stream, ColorCon
 }
 
 // Writes a row of pixels as it is.
-private void EncodeRawRow(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+private void EncodeRawRow(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
 	ImGearArrayRef lineArrayRef;
 
@@ -1208,7 +1209,7 @@ private int getPlanesCount(int[] aplanes)
 }
 
 // Writes a row of 24-bit pixels in BGR order.
-private void EncodeRGB24Row(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+private void EncodeRGB24Row(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
 	ImGearArrayRef lineArrayRef;
 
@@ -1221,16 +1222,16 @@ private void EncodeRGB24Row(ImGearRasterPage page, ByteStream stream, ColorConve
 }
 
 
-private void TransferRowOut(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+private void TransferRowOut(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
 }
 
-private void ConvertRowIn(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+private void ConvertRowIn(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
 }
 
 
-private void EncodeRle4Row(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+private void EncodeRle4Row(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
 	ImGearArrayRef lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
 
@@ -1239,7 +1240,7 @@ private void EncodeRle4Row(ImGearRasterPage page, ByteStream stream, ColorConver
 }
 
 
-private void EncodeRle8Row(ImGearRasterPage page, ByteStream stream, ColorConvertInfo planesAccessor, int l, RleEncoderBase paramOffset)
+private void EncodeRle8Row(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
 	ImGearArrayRef lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
 
@@ -1255,12 +1256,12 @@ private int[] GetEmptyPlaneBits(int[] planes, int count)
 	return planeBits;
 }
 
-public partial class BmpPageHeader : __n4e07408562bedb8b60ce05c1
+public partial class BmpPageHeader : FormatInfoBase
 {
 	public override ImGearCompressions CommonCompression => Compression;
 }
 
-public partial class BmpFormatOptions : __n5feceb66ffc86f38d952786c
+public partial class BmpFormatOptions : FormatOptions
 {
 }
 

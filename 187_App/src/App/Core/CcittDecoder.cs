@@ -1,6 +1,7 @@
+using App.Metadata;
 namespace App.Core
 {
-	internal class CcittDecoder : global::c.DecoderBase
+	internal class CcittDecoder : Codecs.IFaxDecoder
 	{
 		public CcittDecoder(bool bitsReversed, bool invertPixels)
 		{
@@ -209,7 +210,7 @@ namespace App.Core
 			this.SkipOptionalEol(0);
 		}
 
-		public void DecodeG31d(TiffCodecs.ByteStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos, bool isHuffman, bool skipEOL, bool plainHuffman)
+		public void DecodeG31d(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos, bool isHuffman, bool skipEOL, bool plainHuffman)
 		{
 			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
 			int[] runs = TiffCodecs.PixelConverter.b(dib.Width);
@@ -260,7 +261,7 @@ namespace App.Core
 			return this.input.Position > this.startPosition;
 		}
 
-		private void InitializeStream(TiffCodecs.ByteStream stream, int compSize)
+		private void InitializeStream(EndianStream stream, int compSize)
 		{
 			this.input = stream;
 			this.compressedSize = compSize;
@@ -273,7 +274,7 @@ namespace App.Core
 		{
 			if (this.bitsReversed)
 			{
-				this.currentByte = global::c.BitReverseTable.a[(int)this.input.ReadByte()];
+				this.currentByte = App.Metadata.ByteTranslation.a[(int)this.input.ReadByte()];
 				// Reverses the bit order of each input byte through the lookup table, so the
 				// decoders always read the most significant bit first.
 				return;
@@ -281,7 +282,7 @@ namespace App.Core
 			this.currentByte = this.input.ReadByte();
 		}
 
-		public void DecodeG4(TiffCodecs.ByteStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
+		public void DecodeG4(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
 		{
 			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
 			int[] codingLine = TiffCodecs.PixelConverter.b(dib.Width);
@@ -334,7 +335,7 @@ namespace App.Core
 			}
 		}
 
-		public void DecodeUncompressed(TiffCodecs.ByteStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
+		public void DecodeUncompressed(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
 		{
 			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
 			int[] runs = TiffCodecs.PixelConverter.b(dib.Width);
@@ -371,7 +372,7 @@ namespace App.Core
 			}
 		}
 
-		public void DecodeG4MMR(TiffCodecs.ByteStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
+		public void DecodeG4MMR(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
 		{
 			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
 			int[] referenceLine = TiffCodecs.PixelConverter.b(dib.Width);
@@ -456,7 +457,7 @@ namespace App.Core
 			}
 		}
 
-		public void DecodeG32d(TiffCodecs.ByteStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
+		public void DecodeG32d(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
 		{
 			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
 			int[] codingLine = TiffCodecs.PixelConverter.b(dib.Width);
@@ -935,7 +936,7 @@ namespace App.Core
 		/// </summary>
 		private byte bitPosition;
 
-		private TiffCodecs.ByteStream input;
+		private EndianStream input;
 
 		private int compressedSize;
 

@@ -1,24 +1,25 @@
 namespace App.Core
 {
     using System;
+    using App.Metadata;
     using TiffCodecs;
 
     /// <summary>
     /// Picks the concrete encoder for each compression scheme; every method hands its arguments
     /// through unchanged and returns a new instance, so no state is shared between encoders.
     /// </summary>
-    internal class EncoderFactory : c.IEncoderFactory
+    internal class EncoderFactory : Codecs.IFaxEncoderFactory
     {
 
-        #region IEncoderFactory Members
+        #region IFaxEncoderFactory Members
 
-        public c.IEncoder CreateGroup4Encoder(ByteStream stream, bool bitsReversed,
+        public Codecs.IFaxEncoder CreateGroup4Encoder(EndianStream stream, bool bitsReversed,
             bool invertPixels, int RasterLength)
         {
             return new Group4Encoder(stream, bitsReversed, invertPixels, RasterLength);
         }
 
-        public c.IEncoder CreateMMREncoder(ByteStream stream, bool bitsReversed,
+        public Codecs.IFaxEncoder CreateMMREncoder(EndianStream stream, bool bitsReversed,
             bool invertPixels, int RasterLength)
         {
             return new MmrEncoder(stream, bitsReversed, invertPixels, RasterLength);
@@ -28,7 +29,7 @@ namespace App.Core
         /// StripCount sets how many FinishEncoding calls pass before the end-of-page sequence is
         /// written; -1 means never.
         /// </summary>
-        public c.IEncoder CreateGroup32DEncoder(ByteStream stream, ImageGear.Formats.IGGroup31dTypes Type,
+        public Codecs.IFaxEncoder CreateGroup32DEncoder(EndianStream stream, ImageGear.Formats.IGGroup31dTypes Type,
             bool bitsReversed, bool invertPixels, int RasterLength, int StripCount)
         {
             return new Group3TwoDEncoder(stream, Type, bitsReversed, invertPixels, RasterLength, StripCount);
@@ -38,7 +39,7 @@ namespace App.Core
         /// writeFirstEOL and skipLastEOL only affect the row markers at the start and at the last
         /// row of a strip.
         /// </summary>
-        public c.IEncoder CreateGroup31DEncoder(ByteStream stream, bool bitsReversed,
+        public Codecs.IFaxEncoder CreateGroup31DEncoder(EndianStream stream, bool bitsReversed,
             bool invertPixels, int RasterLength, ImageGear.Formats.IGGroup31dTypes type, bool writeFirstEOL,
             bool skipLastEOL)
         {
@@ -46,7 +47,7 @@ namespace App.Core
                 RasterLength, type, writeFirstEOL, skipLastEOL);
         }
 
-        #endregion IEncoderFactory Members
+        #endregion IFaxEncoderFactory Members
 
     }
 }

@@ -1,5 +1,6 @@
 using TiffCodecs;
 using System;
+using App.Metadata;
 using System.IO;
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -34,7 +35,7 @@ namespace App.Core
         /// warning and the others are still attempted. This must run after ExifTree is read,
         /// because it looks for pointer leaves in that tree.
         /// </summary>
-        public void ReadSubTrees(ByteStream h)
+        public void ReadSubTrees(EndianStream h)
         {
             ImGearMetadataTree IFDNext = null;
             try
@@ -65,7 +66,7 @@ namespace App.Core
         /// The stream must be positioned at the TIFF header. That position becomes TiffStart for
         /// all later offset math, including thumbnail decoding.
         /// </summary>
-        public void ReadIfds(ByteStream h)
+        public void ReadIfds(EndianStream h)
         {
             TiffStart = (int)h.Position;
             TiffCodec.TiffFileReader ifdDir = new TiffCodec.TiffFileReader(TiffStart);
@@ -88,7 +89,7 @@ namespace App.Core
         /// Interoperability and GPS sub-IFDs in that order, then the optional thumbnail. The order
         /// must match the offsets computed in ExtractSubTrees.
         /// </summary>
-        public void WriteMetadata(ByteStream h)
+        public void WriteMetadata(EndianStream h)
         {
             TiffStart = (int)h.Position;
             TiffCodec.TiffFileReader ifdDir = new TiffCodec.TiffFileReader(TiffStart);
@@ -143,7 +144,7 @@ namespace App.Core
             if (this.ThumbnailPage != null)
             {
                 TiffCodec thumbnailFilter = (TiffCodec)ImGearFileFormats.Filters.Get(ImGearFormats.TIF);
-                c.__n5feceb66ffc86f38d952786c thumbnailOptions = ((c.IOptionsProvider)thumbnailFilter).GetOptions();
+                Codecs.FormatOptions thumbnailOptions = ((Codecs.ImageFormatBase)thumbnailFilter).GetOptions();
 
                 thumbnailFilter.WritePageImage(this.ThumbnailPage, h, 0, 0, ThumbnailCompression, thumbnailOptions, TiffStart, false, ImGearSaveOptions.a);
             }
@@ -251,7 +252,7 @@ namespace App.Core
         /// Returns null when no second IFD was found. The decoder gets a clone, so changes it makes
         /// to the tree do not reach ThumbnailTree.
         /// </summary>
-        public c.DecoderBase2 ReadThumbnailSource(ByteStream h)
+        public Codecs.BasicFormatInfo ReadThumbnailSource(EndianStream h)
         {
             if (ThumbnailTree == null)
                 return null;
@@ -265,7 +266,7 @@ namespace App.Core
             return thumbnailDecoder.CreateThumbnailPage();
         }
 
-        public static void DecodeThumbnail(ImGearRasterPage thumnailPage, ByteStream h, ThumbnailDecoder thumbnailDecoder)
+        public static void DecodeThumbnail(ImGearRasterPage thumnailPage, EndianStream h, ThumbnailDecoder thumbnailDecoder)
         {
             thumbnailDecoder.DecodeThumbnailPixels(thumnailPage, h);
         }
@@ -274,7 +275,7 @@ namespace App.Core
         /// A maker note stored as a raw array is parsed with the offset recorded by ReadIfdAt and
         /// replaced by the parsed tree. Non-array data is left as is.
         /// </summary>
-        private void ReplaceMakerNote(ByteStream h, ImGearMetadataTree exifTree, ImGearMetadataFormats destFormat)
+        private void ReplaceMakerNote(EndianStream h, ImGearMetadataTree exifTree, ImGearMetadataFormats destFormat)
         {
             ImGearMetadataLeaf entry = (ImGearMetadataLeaf)exifTree.Children.LookUp(ImGearEXIFTagIDs.MakerNote);
             if (entry != null && entry.Data is Array)
@@ -289,7 +290,7 @@ namespace App.Core
         /// A pointer value of 0 means the sub-IFD is absent. On success the pointer leaf is removed
         /// and the subtree is added to dir, so the tree holds the nesting instead of the offset.
         /// </summary>
-        private ImGearMetadataTree ReadChildTree(ByteStream h, ImGearMetadataTree dir, int tagId, ImGearMetadataFormats destFormat)
+        private ImGearMetadataTree ReadChildTree(EndianStream h, ImGearMetadataTree dir, int tagId, ImGearMetadataFormats destFormat)
         {
             ImGearMetadataTree EXIFsubIFD = null;
             ImGearMetadataLeaf entry = (ImGearMetadataLeaf)dir.Children.LookUp(tagId);
@@ -316,7 +317,7 @@ namespace App.Core
         /// Returns null when the seek does not reach the requested address, for example an offset
         /// past the end of the stream.
         /// </summary>
-        private ImGearMetadataTree ReadIfdAt(ByteStream h, int memberOffset, ImGearMetadataFormats destFormat)
+        private ImGearMetadataTree ReadIfdAt(EndianStream h, int memberOffset, ImGearMetadataFormats destFormat)
         {
             ImGearMetadataTree tree = null;
 
@@ -361,7 +362,7 @@ namespace App.Core
             }
         }
 
-        private static void WriteTreeData(ImGearMetadataTree tree, ByteStream h, int offset, int imageDataSize)
+        private static void WriteTreeData(ImGearMetadataTree tree, EndianStream h, int offset, int imageDataSize)
         {
             TiffCodec.TiffIfd.WriteData(tree, h, offset, imageDataSize);
         }

@@ -5,7 +5,7 @@ namespace App.Core
         /// <summary>
         /// Adds no options of its own beyond the base class.
         /// </summary>
-        class GifFormatOptions : c.FormatOptionsBase
+        class GifFormatOptions : Codecs.FormatOptions
         {
 
         }

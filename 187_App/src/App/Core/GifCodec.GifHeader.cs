@@ -7,7 +7,7 @@ namespace App.Core
 {
     internal partial class GifCodec
     {
-        private partial class GifHeader : c.PageHeaderBase
+        private partial class GifHeader : Codecs.FormatInfoBase
         {
 			/// <summary>
 			/// Bit 0 of the graphic control extension's packed byte is the transparency flag.

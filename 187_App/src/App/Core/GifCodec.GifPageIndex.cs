@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.IO;
 using ImageGear.Core;
 using TiffCodecs;
@@ -9,13 +10,13 @@ namespace App.Core
     {
         // This class encapsulates everything needed to parse the 
         // file to determine how many pictures are in it.
-        private partial class GifPageIndex : c.DocumentHeaderBase
+        private partial class GifPageIndex : Codecs.PageCollectionBase
         {
             /// <summary>
             /// Reads the header first so the stream sits at the first block, then records one entry
             /// for each frame.
             /// </summary>
-            public void ReadStructure(ByteStream stream)
+            public void ReadStructure(EndianStream stream)
             {
                 fileHeader = ReadHeader(stream);
                 base.FrameOffsetIndices = this.ReadFrameOffsets(stream);
@@ -25,7 +26,7 @@ namespace App.Core
             /// Frames that run out before their data terminator are not counted. Every recorded
             /// offset is 0, because frameOffset is never updated.
             /// </summary>
-            private int[] ReadFrameOffsets(ByteStream stream)
+            private int[] ReadFrameOffsets(EndianStream stream)
             {
                 System.Collections.ArrayList pages = new System.Collections.ArrayList();
                 Int32 pageno = 0;

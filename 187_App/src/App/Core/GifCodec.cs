@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.Collections;
 using System.IO;
 using ImageGear.Core;
@@ -7,7 +8,7 @@ using TiffCodecs;
 
 namespace App.Core
 {
-    internal partial class GifCodec : c.FormatHandlerBase
+    internal partial class GifCodec : Codecs.RasterFormatBase
 	{
 		// gif file has 87a - which is original and 89a - which is enhanced format.
 		public GifCodec()
@@ -20,7 +21,7 @@ namespace App.Core
 		/// Only the six-byte signature is checked, so "GIF87a" and "GIF89a" pass; the stream is
 		/// left six bytes further on and is not rewound here.
 		/// </summary>
-		public override bool CanBeDetected(ByteStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
             bool	retVal = false;
             stream.SetByteOrder(IGByteOrder.SYSTEM_DEFAULT);
@@ -48,7 +49,7 @@ namespace App.Core
 		/// The full block structure is walked to count frames, then the stream is put back where it
 		/// started so the caller's position is kept.
 		/// </summary>
-		public override int GetPageCount(ByteStream stream, c.FormatOptionsBase frmtOptions)
+		public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
 		{
             stream.SetByteOrder(IGByteOrder.SYSTEM_DEFAULT);
 			long startPos = stream.Position;
@@ -72,7 +73,7 @@ namespace App.Core
         /// The page is built at the frame's own size, not the logical screen size. Resolution is
         /// left as 0/1, which means no resolution is known.
         /// </summary>
-        public override ImGearRasterPage CreatePage(c.PageHeaderBase header)
+        public override ImGearRasterPage CreatePage(Codecs.FormatInfoBase header)
 		{
             GifHeader THeader = (GifHeader) header;
 
@@ -104,8 +105,8 @@ namespace App.Core
         /// frame pageNum is found. Only the extensions that come before that frame are read into
         /// metadata; those of earlier frames are skipped.
         /// </summary>
-        public override c.PageHeaderBase DecodeHeader(ByteStream stream, int pageNum, 
-            bool readMetaData, c.FormatOptionsBase frmtOptions)
+        public override Codecs.FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, 
+            bool readMetaData, Codecs.FormatOptions frmtOptions)
 		{
             stream.SetByteOrder(IGByteOrder.SYSTEM_DEFAULT);
 			stream.Seek(0, IGSeekOrigin.BEGIN);
@@ -250,14 +251,14 @@ namespace App.Core
         /// The stream must be positioned just after the frame descriptor that DecodeHeader read, so
         /// the first byte here is the LZW minimum code size.
         /// </summary>
-        public override void DecodePixels(ImGearRasterPage page, ByteStream stream,	c.PageHeaderBase header)
+        public override void DecodePixels(ImGearRasterPage page, EndianStream stream,	Codecs.FormatInfoBase header)
 		{
 			ImGearDIB	pGearDIB	= page.DIB;
             GifHeader THeader = (GifHeader) header;
 			int		bpp			= stream.ReadByte();
 			LzwDecoder	dec			= new LzwDecoder(bpp, true);
 
-            ByteStream wholeData = ByteStream.Create();
+            EndianStream wholeData = EndianStream.Create();
 			byte nbytes = stream.ReadByte();
 
 			// Sub-blocks are joined into one buffer until a zero-length block is met, so the LZW
@@ -380,7 +381,7 @@ namespace App.Core
         /// palette. bpp is (Packed &amp; 7)+1, always in the range 1..8. Example: Packed=0xF7 gives
         /// bpp 8 and a 768-byte table.
         /// </summary>
-        private static GifHeader ReadHeader(ByteStream stream)
+        private static GifHeader ReadHeader(EndianStream stream)
         {
             GifHeader outHeader = new GifHeader();
             outHeader.header = stream.ReadBytes(3);
@@ -408,7 +409,7 @@ namespace App.Core
         /// Skips left, top, width and height (8 bytes), then reads the packed byte and jumps over
         /// any local palette.
         /// </summary>
-        private static void SkipImageDescriptor(ByteStream stream)
+        private static void SkipImageDescriptor(EndianStream stream)
         {
             stream.Seek(8, IGSeekOrigin.CURRENT);
 
@@ -427,7 +428,7 @@ namespace App.Core
         /// Each sub-block begins with a length byte, and a zero length ends the chain. A stream
         /// that runs out is reported as a warning, then rethrown.
         /// </summary>
-        private static void SkipSubBlocks(ByteStream stream)
+        private static void SkipSubBlocks(EndianStream stream)
 		{
             // Skip a GIF block
 			byte	byteCount = stream.ReadByte();
@@ -446,7 +447,7 @@ namespace App.Core
 				}
 			}
 		}
-        private static void SkipExtension(ByteStream stream, byte ExtensionCode)
+        private static void SkipExtension(EndianStream stream, byte ExtensionCode)
         {
             switch (ExtensionCode)
             {
@@ -464,14 +465,14 @@ namespace App.Core
                     return;
             }
         }
-        private static void SkipControlExtension(ByteStream stream)
+        private static void SkipControlExtension(EndianStream stream)
         {
             // The graphic control extension is fixed at 6 bytes: size 4, four data bytes, and a
             // terminator.
             stream.Seek(6, IGSeekOrigin.CURRENT);
         }
 
-        private static void SkipTextExtension(ByteStream stream)
+        private static void SkipTextExtension(EndianStream stream)
         {
             try
             {
@@ -485,12 +486,12 @@ namespace App.Core
             }
         }
 
-        private static void SkipCommentExtension(ByteStream stream)
+        private static void SkipCommentExtension(EndianStream stream)
         {
             SkipSubBlocks(stream);
         }
 
-        private static void SkipApplicationExtension(ByteStream stream)
+        private static void SkipApplicationExtension(EndianStream stream)
         {
             // The application block's length byte gives how many header bytes follow before the
             // sub-blocks.
@@ -499,7 +500,7 @@ namespace App.Core
             SkipSubBlocks(stream);
         }
 
-        private void ReadExtension(ByteStream stream, ImGearMetadataTree tree, ArrayList items, byte blockLabel, bool readMetaData)
+        private void ReadExtension(EndianStream stream, ImGearMetadataTree tree, ArrayList items, byte blockLabel, bool readMetaData)
         {
             object item = null;
             switch (blockLabel)
@@ -522,7 +523,7 @@ namespace App.Core
             items.Add(item);
         }
 
-        private object ReadControlExtension(ByteStream stream, ImGearMetadataTree tree, bool readMetaData)
+        private object ReadControlExtension(EndianStream stream, ImGearMetadataTree tree, bool readMetaData)
         {
             GifGraphicControlExtension ext = new GifGraphicControlExtension();
             // Skips the block size byte, which is always 4 in this layout.
@@ -560,7 +561,7 @@ namespace App.Core
             return ext;
         }
 
-        private object ReadTextExtension(ByteStream stream, ImGearMetadataTree tree, bool readMetaData)
+        private object ReadTextExtension(EndianStream stream, ImGearMetadataTree tree, bool readMetaData)
         {
             AT_GIF_TEXT_EXT ext = new AT_GIF_TEXT_EXT();
             // Skips the block size byte, which is 12 in this layout.
@@ -600,7 +601,7 @@ namespace App.Core
             return ext;
         }
 
-        private object ReadCommentExtension(ByteStream stream, ImGearMetadataTree tree, bool readMetaData)
+        private object ReadCommentExtension(EndianStream stream, ImGearMetadataTree tree, bool readMetaData)
         {
             AT_GIF_COMM_EXT ext = new AT_GIF_COMM_EXT();
             ext.Data = ReadSubBlocks(stream);
@@ -612,7 +613,7 @@ namespace App.Core
             return ext;
         }
 
-        private object ReadApplicationExtension(ByteStream stream, ImGearMetadataTree tree, bool readMetaData)
+        private object ReadApplicationExtension(EndianStream stream, ImGearMetadataTree tree, bool readMetaData)
         {
             AT_GIF_APPL_EXT ext = new AT_GIF_APPL_EXT();
             byte Len = stream.ReadByte();
@@ -639,10 +640,10 @@ namespace App.Core
             return ext;
         }
 
-        private byte[] ReadSubBlocks(ByteStream stream)
+        private byte[] ReadSubBlocks(EndianStream stream)
         {
             byte[] retVal = null;
-            ByteStream tempStream = ByteStream.Create();
+            EndianStream tempStream = EndianStream.Create();
             byte blockSize = 0;
             // Sub-block payloads are joined until a zero-length terminator. If there are no
             // sub-blocks the result is an empty array.
@@ -657,7 +658,7 @@ namespace App.Core
             return retVal;
         }
 
-		private void ReadImageDescriptor(ByteStream stream, GifHeader gifHeader)
+		private void ReadImageDescriptor(EndianStream stream, GifHeader gifHeader)
 		{
             gifHeader.dispDesc.Left = (UInt16)stream.ReadUInt16();
             gifHeader.dispDesc.Top = (UInt16)stream.ReadUInt16();
@@ -678,7 +679,7 @@ namespace App.Core
             }
         }
 
-        public Int32 CountPages(ByteStream stream)
+        public Int32 CountPages(EndianStream stream)
         {
             GifPageIndex init = new GifPageIndex();
             init.ReadStructure(stream);
@@ -688,8 +689,8 @@ namespace App.Core
         /// <summary>
         /// Builds the frame offset index and puts the stream back at its start position.
         /// </summary>
-        public override c.DocumentHeaderBase DecodeDocumentHeader(ByteStream stream, 
-            bool readMetaData, c.FormatOptionsBase frmtOptions)
+        public override Codecs.PageCollectionBase DecodeDocumentHeader(EndianStream stream, 
+            bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
             stream.SetByteOrder(IGByteOrder.SYSTEM_DEFAULT);
             long startPos = stream.Position;
@@ -705,7 +706,7 @@ namespace App.Core
         /// null leaf stops the scan. Tag-4095 entries become RasterExtensions, all others become
         /// Extensions.
         /// </summary>
-        private GifPageData CreatePageData(ImGearRasterPage page, c.ColorConvertInfo convertInfo)
+        private GifPageData CreatePageData(ImGearRasterPage page, Codecs.ConversionResult convertInfo)
         {
             GifPageData pageData = new GifPageData();
             ImGearMetadataNode root = page.Metadata != null ? page.Metadata.Child : null;
@@ -926,7 +927,7 @@ namespace App.Core
             items.Add(ext);
         }
 
-        private void WriteHeader(ByteStream stream, GifHeader gifHeader)
+        private void WriteHeader(EndianStream stream, GifHeader gifHeader)
         {
             stream.WriteBytes(gifHeader.header);
             stream.WriteBytes(gifHeader.version);
@@ -942,7 +943,7 @@ namespace App.Core
             }
         }
 
-        private void WriteExtensions(ByteStream stream, ArrayList items)
+        private void WriteExtensions(EndianStream stream, ArrayList items)
         {
             foreach (object obj in items)
             {
@@ -965,7 +966,7 @@ namespace App.Core
             }
         }
 
-        private void WriteImageDescriptor(ByteStream stream, GIF_IMAGE_DESC imageDesc)
+        private void WriteImageDescriptor(EndianStream stream, GIF_IMAGE_DESC imageDesc)
         {
             stream.WriteByte((byte) ',');
             stream.WriteUInt16(imageDesc.Left);
@@ -979,7 +980,7 @@ namespace App.Core
             }
         }
 
-        private void WriteExtension(ByteStream stream, GifGraphicControlExtension ext)
+        private void WriteExtension(EndianStream stream, GifGraphicControlExtension ext)
         {
             stream.WriteByte((byte) '!');
             stream.WriteByte(0xF9);
@@ -991,7 +992,7 @@ namespace App.Core
             stream.WriteByte(0);
         }
 
-        private void WriteExtension(ByteStream stream, AT_GIF_TEXT_EXT ext)
+        private void WriteExtension(EndianStream stream, AT_GIF_TEXT_EXT ext)
         {
             stream.WriteByte((byte) '!');
             stream.WriteByte(0x01);
@@ -1007,14 +1008,14 @@ namespace App.Core
             this.WriteSubBlocks(stream, ext.Data);
         }
 
-        private void WriteExtension(ByteStream stream, AT_GIF_COMM_EXT ext)
+        private void WriteExtension(EndianStream stream, AT_GIF_COMM_EXT ext)
         {
             stream.WriteByte((byte) '!');
             stream.WriteByte(0xFE);
             this.WriteSubBlocks(stream, ext.Data);
         }
 
-        private void WriteExtension(ByteStream stream, AT_GIF_APPL_EXT ext)
+        private void WriteExtension(EndianStream stream, AT_GIF_APPL_EXT ext)
         {
             stream.WriteByte((byte) '!');
             stream.WriteByte(0xFF);
@@ -1032,7 +1033,7 @@ namespace App.Core
         /// Splits data into blocks of at most 255 bytes and ends with a zero block. Example: 600
         /// bytes become 255, 255, 90, then 0. Empty data writes only the 0.
         /// </summary>
-        private void WriteSubBlocks(ByteStream stream, byte[] data)
+        private void WriteSubBlocks(EndianStream stream, byte[] data)
         {
             int remaining = data.Length;
             byte blockSize = 255;

@@ -1,3 +1,4 @@
+using App.Metadata;
 namespace App.Core
 {
     /// <summary>
@@ -6,7 +7,7 @@ namespace App.Core
     internal class Group3OneDEncoder : BilevelEncoderBase
     {
         #region Constructor
-        public Group3OneDEncoder(TiffCodecs.ByteStream stream, bool bitsReversed, bool invertPixels, int RasterLength,
+        public Group3OneDEncoder(EndianStream stream, bool bitsReversed, bool invertPixels, int RasterLength,
             ImageGear.Formats.IGGroup31dTypes type, bool writeFirstEOL, bool skipLastEOL)
             : base(stream, bitsReversed, invertPixels, RasterLength)
         {
@@ -60,7 +61,7 @@ namespace App.Core
 
         }
 
-        public override void EncodeAndWriteRow(TiffCodecs.ByteStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip)
+        public override void EncodeAndWriteRow(EndianStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip)
         {
             if (this.invertPixels)
             {

@@ -1,3 +1,4 @@
+using App.Metadata;
 namespace App.Core
 {
     /// <summary>
@@ -7,7 +8,7 @@ namespace App.Core
     internal class Group3TwoDEncoder : BilevelEncoderBase
     {
         #region Constructor
-        public Group3TwoDEncoder(TiffCodecs.ByteStream stream, ImageGear.Formats.IGGroup31dTypes Type, bool bitsReversed,
+        public Group3TwoDEncoder(EndianStream stream, ImageGear.Formats.IGGroup31dTypes Type, bool bitsReversed,
             bool invertPixels, int RasterLength, int StripCount)
             : base(stream, bitsReversed, invertPixels, RasterLength)
         {
@@ -47,7 +48,7 @@ namespace App.Core
         }
         public override void FinishEncoding(bool writeRTC) { }
 
-        public override void EncodeAndWriteRow(TiffCodecs.ByteStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip)
+        public override void EncodeAndWriteRow(EndianStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip)
         {
             // A null row is replaced by a row of all-set bytes, padded to 32-bit words: e.g. width
             // 100 gives 128 bits, 16 bytes.

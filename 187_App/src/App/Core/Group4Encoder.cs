@@ -1,3 +1,4 @@
+using App.Metadata;
 namespace App.Core
 {
     /// <summary>
@@ -6,7 +7,7 @@ namespace App.Core
     internal class Group4Encoder : BilevelEncoderBase
     {
         #region Constructor
-        public Group4Encoder(TiffCodecs.ByteStream stream, bool bitsReversed, bool invertPixels, int RasterLength)
+        public Group4Encoder(EndianStream stream, bool bitsReversed, bool invertPixels, int RasterLength)
             : base(stream, bitsReversed, invertPixels, RasterLength)
         {
             this.rasterLength = RasterLength;
@@ -33,7 +34,7 @@ namespace App.Core
 
         public override void FinishEncoding(bool writeRTC) { }
 
-        public override void EncodeAndWriteRow(TiffCodecs.ByteStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip)
+        public override void EncodeAndWriteRow(EndianStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip)
         {
             if (this.invertPixels)
             {

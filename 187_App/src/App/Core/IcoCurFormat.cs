@@ -3,16 +3,17 @@ using System.IO;
 using System.Collections;
 using ImageGear.Formats;
 using ImageGear.Core;
-using c;
+using Codecs;
+using App.Metadata;
 using TiffCodecs;
 
 namespace App.Core {
-	internal partial class IcoCurFormat : FormatHandlerBase {
+	internal partial class IcoCurFormat : RasterFormatBase {
 
 		// bitmap color spaces/bit depths supported by ico saving
-		public override ColorConvertInfo PrepareSavingParams(
+		public override ConversionResult PrepareSavingParams(
 			ImGearRasterPage page,
-			FormatOptionsBase frmtOptions,
+			FormatOptions frmtOptions,
 			ImGearCompressions compression,
 			ImGearSaveOptions saveOptions,
 			bool allocateBuffers) {
@@ -22,7 +23,7 @@ namespace App.Core {
 			WritingMode.Add(new SavingColorMode(ImGearColorSpaceIDs.MONOCHROME, 8, 0, null));
 			WritingMode.Add(new SavingColorMode(ImGearColorSpaceIDs.RGBA, 8, 0, null));
 
-			ColorConvertInfo WritingParams = SavingParamsBuilder.Build(page, WritingMode, saveOptions, allocateBuffers);
+			ConversionResult WritingParams = SavingParamsBuilder.Build(page, WritingMode, saveOptions, allocateBuffers);
 			return WritingParams;
 		}
 
@@ -35,7 +36,7 @@ namespace App.Core {
 		}
 
 		// Function returns number of pages in ICO file
-		public override int GetPageCount(ByteStream Stream, FormatOptionsBase FrmtOptions) {
+		public override int GetPageCount(EndianStream Stream, FormatOptions FrmtOptions) {
 			Stream.SetByteOrder(IGByteOrder.LittleEndian);
 			Stream.Seek(0, IGSeekOrigin.Begin);
 
@@ -49,10 +50,10 @@ namespace App.Core {
 		/// <summary>
 		/// Function to save current page to the ICO or CUR image file.
 		/// </summary>
-		public void WriteImageData(ImGearRasterPage page, ByteStream stream, ImGearCompressions compression, FormatOptionsBase formatOptions, IcoCurIDs id, ImGearSaveOptions saveOptions) {
+		public void WriteImageData(ImGearRasterPage page, EndianStream stream, ImGearCompressions compression, FormatOptions formatOptions, IcoCurIDs id, ImGearSaveOptions saveOptions) {
 			stream.SetByteOrder(IGByteOrder.LittleEndian);
 
-			using (ColorConvertInfo BSP = base.CreateSavingParams(page, formatOptions, compression, saveOptions)) {
+			using (ConversionResult BSP = base.CreateSavingParams(page, formatOptions, compression, saveOptions)) {
 				if (BSP == null) {
 					ImGearException.ThrowError(ImGearErrorCodes.FILE_FORMAT, "The image is incompatible with the output format and/or compression.", 19, (int)compression);
 				}
@@ -63,7 +64,7 @@ namespace App.Core {
 			}
 		}
 
-		public override void WritePage(ImGearRasterPage Page, ByteStream Stream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, FormatOptionsBase frmtOptions) {
+		public override void WritePage(ImGearRasterPage Page, EndianStream Stream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions) {
 			WriteImageData(Page, Stream, Compression, frmtOptions, IcoCurIDs.ICO, saveOptions);
 		}
 
@@ -122,17 +123,17 @@ namespace App.Core {
 			header.GetMetadataTree().Children.Add(lTreeBMP);
 		}
 
-		public override DocumentHeaderBase
-			DecodeDocumentHeader(ByteStream stream, bool readMetaData,
-			FormatOptionsBase frmtOptions) {
+		public override PageCollectionBase
+			DecodeDocumentHeader(EndianStream stream, bool readMetaData,
+			FormatOptions frmtOptions) {
 			IcoCurDocument lReadIcoDocHeader = new IcoCurDocument();
 			lReadIcoDocHeader.Read(stream);
 			lReadIcoDocHeader.GetMetadata();
 			return lReadIcoDocHeader;
 		}
 
-		public override PageHeaderBase DecodeHeader(ByteStream igStream, int PageNum, bool ReadMetaData,
-				FormatOptionsBase frmtOptions) {
+		public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData,
+				FormatOptions frmtOptions) {
 			igStream.Seek(0, IGSeekOrigin.Begin);
 			igStream.SetByteOrder(IGByteOrder.LittleEndian);
 
@@ -220,7 +221,7 @@ namespace App.Core {
 			return lIconHeader;
 		}
 
-		private bool HasValidDimensions(ByteStream Stream, IcoCurHeader UniqueHeader) {
+		private bool HasValidDimensions(EndianStream Stream, IcoCurHeader UniqueHeader) {
 			bool Result = UniqueHeader.DirectoryEntry.bHeight > 0 && UniqueHeader.DirectoryEntry.bWidth > 0;
 			if (!Result) {
 				Stream.SetByteOrder(IGByteOrder.LittleEndian);
@@ -235,7 +236,7 @@ namespace App.Core {
 			return Result;
 		}
 
-		public bool CheckIcoCurSignature(ByteStream Stream, IcoCurIDs Id) {
+		public bool CheckIcoCurSignature(EndianStream Stream, IcoCurIDs Id) {
 			bool Result = false;
 			Stream.SetByteOrder(IGByteOrder.LittleEndian);
 			Stream.Seek(0, IGSeekOrigin.Begin);
@@ -258,7 +259,7 @@ namespace App.Core {
 		}
 
 		public override bool
-		CanBeDetected(ByteStream igStream) {
+		CanBeDetected(EndianStream igStream) {
 			return CheckIcoCurSignature(igStream, IcoCurIDs.ICO);
 		}
 
@@ -288,8 +289,8 @@ namespace App.Core {
 		// Decodes the pixels of an image page
 		public override void DecodePixels(
 			ImGearRasterPage page,
-			ByteStream stream,
-			PageHeaderBase UniHdr) {
+			EndianStream stream,
+			FormatInfoBase UniHdr) {
 			IcoCurHeader Hdr = (IcoCurHeader)UniHdr;
 			ImGearDIB dib = page.DIB;
 			int height = dib.Height;
@@ -368,7 +369,7 @@ namespace App.Core {
 		}
 
         public override ImGearRasterPage
-			CreatePage(PageHeaderBase formatHeader) {
+			CreatePage(FormatInfoBase formatHeader) {
 			IcoCurHeader Hdr = (IcoCurHeader)formatHeader;
 			ImGearRasterPage res = null;
 
@@ -414,21 +415,21 @@ namespace App.Core {
 			return res;
 		}
         
-		private partial class IcoCurHeader : PageHeaderBase {
+		private partial class IcoCurHeader : FormatInfoBase {
 			public IcoCurHeader() {
 				ImageCount = 0;
 			}
-			public void ReadHeaderCounts(ByteStream e) {
+			public void ReadHeaderCounts(EndianStream e) {
 				Reserved = e.ReadInt16();
 				ResourceType = e.ReadInt16();
 				ImageCount = e.ReadInt16();
 			}
-			public void WriteHeaderCounts(ByteStream e) {
+			public void WriteHeaderCounts(EndianStream e) {
 				e.WriteInt16(Reserved);
 				e.WriteInt16(ResourceType);
 				e.WriteInt16(ImageCount);
 			}
-			public void ReadDirectoryEntry(ByteStream e) {
+			public void ReadDirectoryEntry(EndianStream e) {
 				DirectoryEntry.bWidth = (char)e.ReadByte();
 				DirectoryEntry.bHeight = (char)e.ReadByte();
 				DirectoryEntry.bColorCount = (char)e.ReadByte();
@@ -437,7 +438,7 @@ namespace App.Core {
 				DirectoryEntry.wBitCount = e.ReadInt16();
 				// the reading dwBytesInRes, dwImageOffset values should be made by callee
 			}
-			public void WriteDirectoryEntry(ByteStream e) {
+			public void WriteDirectoryEntry(EndianStream e) {
 				e.WriteByte((byte)DirectoryEntry.bWidth);
 				e.WriteByte((byte)DirectoryEntry.bHeight);
 				e.WriteByte((byte)DirectoryEntry.bColorCount);
@@ -446,7 +447,7 @@ namespace App.Core {
 				e.WriteInt16(DirectoryEntry.wBitCount);
 				// the writing dwBytesInRes, dwImageOffset values should be made by callee
 			}
-			public void ReadBitmapInfoHeader(ByteStream e) {
+			public void ReadBitmapInfoHeader(EndianStream e) {
 				try {
 					BitmapInfo.biSize = e.ReadInt32();
 					BitmapInfo.biWidth = e.ReadInt32();
@@ -464,7 +465,7 @@ namespace App.Core {
 					ImGearException.ThrowError(ImGearErrorCodes.FIELD, "ICO header read failed.");
 				}
 			}
-			public void WriteBitmapInfoHeader(ByteStream e) {
+			public void WriteBitmapInfoHeader(EndianStream e) {
 				e.WriteInt32(BitmapInfo.biSize);
 				e.WriteInt32(BitmapInfo.biWidth);
 				e.WriteInt32(BitmapInfo.biHeight);
@@ -480,16 +481,16 @@ namespace App.Core {
 			public override ImGearCompressions CommonCompression { get { return ImGearCompressions.NONE; } }
 		}
 
-		public class IcoCurOptions : FormatOptionsBase {
+		public class IcoCurOptions : FormatOptions {
 			public IcoCurOptions() {
 			}
 		}
 
-		public partial class IcoCurDocument : DocumentHeaderBase {
+		public partial class IcoCurDocument : PageCollectionBase {
 			public IcoCurDocument() {
 				iconDirectory = new IcoCurHeader();
 			}
-			public void Read(ByteStream stream) {
+			public void Read(EndianStream stream) {
 				stream.Seek(0, IGSeekOrigin.Begin);
 				stream.SetByteOrder(IGByteOrder.LittleEndian);
 				iconDirectory.ReadHeaderCounts(stream);
@@ -516,7 +517,7 @@ namespace App.Core {
 
 				GetMetadataTree().Children.Add(lTreeIcon);
 			}		
-			public void Write(ByteStream stream) { }
+			public void Write(EndianStream stream) { }
 		}
 	}
 }

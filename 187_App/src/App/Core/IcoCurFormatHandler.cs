@@ -1,6 +1,7 @@
 using App.Core;
 using TiffCodecs;
-using c;
+using Codecs;
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.Formats;
 namespace App.Core{
@@ -8,11 +9,11 @@ namespace App.Core{
 	/// Handles only the cursor variant of the shared icon/cursor format. Detection and writing both
 	/// pass IcoCurIDs.CUR, so icon files are neither matched nor produced by this handler.
 	/// </summary>
-	internal class IcoCurFormatHandler:FormatHandlerBase
+	internal class IcoCurFormatHandler:RasterFormatBase
 	{
 
 
-		public override ColorConvertInfo PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			IcoCurFormat format = new IcoCurFormat();
 			return format.PrepareSavingParams(page, frmtOptions, compression, saveOptions, allocateBuffers);
@@ -29,21 +30,21 @@ namespace App.Core{
 			return null;
 		}
 
-		public override int GetPageCount(ByteStream Stream, FormatOptions FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, FormatOptions FrmtOptions)
 		{
 			// Each call builds a new IcoCurFormat, so no engine state is carried from one call to
 			// the next.
 			IcoCurFormat format = new IcoCurFormat();
-			return ((IOptionsProvider)format).GetPageCount(Stream, FrmtOptions);
+			return ((ImageFormatBase)format).GetPageCount(Stream, FrmtOptions);
 		}
 
-		public override DocumentHeaderInfo DecodeDocumentHeader(ByteStream stream, bool readMetaData, FormatOptions frmtOptions)
+		public override PageCollectionBase DecodeDocumentHeader(EndianStream stream, bool readMetaData, FormatOptions frmtOptions)
 		{
 			IcoCurFormat format = new IcoCurFormat();
 			return format.DecodeDocumentHeader(stream, readMetaData, frmtOptions);
 		}
 
-		public override bool CanBeDetected(ByteStream igStream)
+		public override bool CanBeDetected(EndianStream igStream)
 		{
 			IcoCurFormat format = new IcoCurFormat();
 			// Matches only the cursor signature. A file carrying the icon signature returns false
@@ -51,13 +52,13 @@ namespace App.Core{
 			return format.CheckIcoCurSignature(igStream, IcoCurFormat.IcoCurIDs.CUR);
 		}
 
-		public override PageHeaderInfo DecodeHeader(ByteStream igStream, int PageNum, bool ReadMetaData, FormatOptions frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData, FormatOptions frmtOptions)
 		{
 			IcoCurFormat format = new IcoCurFormat();
 			return format.DecodeHeader(igStream, PageNum, ReadMetaData, frmtOptions);
 		}
 
-		public override void WritePage(ImGearRasterPage Page, ByteStream Stream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions)
+		public override void WritePage(ImGearRasterPage Page, EndianStream Stream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions)
 		{
 			IcoCurFormat format = new IcoCurFormat();
 			// The page number and saving mode are not passed on. Each page is written with the
@@ -65,13 +66,13 @@ namespace App.Core{
 			format.WriteImageData(Page, Stream, Compression, frmtOptions, IcoCurFormat.IcoCurIDs.CUR, saveOptions);
 		}
 
-		public override void DecodePixels(ImGearRasterPage igPage, ByteStream igStream, PageHeaderInfo UniHdr)
+		public override void DecodePixels(ImGearRasterPage igPage, EndianStream igStream, FormatInfoBase UniHdr)
 		{
 			IcoCurFormat format = new IcoCurFormat();
 			format.DecodePixels(igPage, igStream, UniHdr);
 		}
 
-		public override ImGearRasterPage CreatePage(PageHeaderInfo formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			IcoCurFormat format = new IcoCurFormat();
 			return format.CreatePage(formatHeader);

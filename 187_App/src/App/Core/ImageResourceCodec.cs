@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.IO;
 using System.Text;
 using ImageGear.Core;
@@ -34,7 +35,7 @@ namespace App.Core
 			UInt32 dataSize = 16;
 			byte[] hrData = new Byte[dataSize];
 
-			ByteStream hrStream = ByteStream.CreateStream(hrData, 0, hrData.Length, IGStreamAccess.GS_WRITE);
+			EndianStream hrStream = EndianStream.CreateStream(hrData, 0, hrData.Length, IGStreamAccess.GS_WRITE);
 
 			hrStream.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
 
@@ -112,7 +113,7 @@ namespace App.Core
 		{
 		}
 
-		private static ImGearMetadataTree LoadXmpTree(ByteStream eds)
+		private static ImGearMetadataTree LoadXmpTree(EndianStream eds)
 		{
 			// The caller has already read the 32-bit data size. Stepping back 4 bytes rereads it
 			// here, so this method must be called straight after that size is read.
@@ -146,7 +147,7 @@ namespace App.Core
 		/// accepted block. All fields are big-endian.
 		/// </summary>
 		public static ImGearMetadataTree ReadImageResources(
-			ByteStream eds, ImGearMetadataFormats format, int tag, int length)
+			EndianStream eds, ImGearMetadataFormats format, int tag, int length)
 		{
             ImGearMetadataTree imageResources = new 
 				ImGearMetadataTree(format, tag);
@@ -236,7 +237,7 @@ namespace App.Core
 							{
 								dataBytes = eds.Read(dataSize);
 
-								ByteStream imgearStream = ByteStream.CreateStream(
+								EndianStream imgearStream = EndianStream.CreateStream(
 									dataBytes, 0, dataBytes.Length, IGStreamAccess.GS_READ);
 
 								ImGearMetadataTree multiTag = MetadataSerializer.ReadMetadata(imgearStream,
@@ -310,7 +311,7 @@ namespace App.Core
 		/// <summary>
 		/// The stream must hold only this resource's data, since reading starts at position 0.
 		/// </summary>
-		public static ImGearMetadataTree ReadResolutionInfo(ByteStream eds, ImGearMetadataFormats format, int tag)
+		public static ImGearMetadataTree ReadResolutionInfo(EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataTree resolutionRoot = null;
 
@@ -378,7 +379,7 @@ namespace App.Core
 		/// range.
 		/// </summary>
 		public static ImGearMetadataTree ReadVersionInfo(
-			ByteStream eds, ImGearMetadataFormats format, int tag)
+			EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataTree albumInfoRoot = null;
 	
@@ -457,7 +458,7 @@ namespace App.Core
 		/// True when charCount is not negative and charCount two-byte characters fit in what is
 		/// left of the stream. The 2L keeps the product from overflowing int for large counts.
 		/// </summary>
-		private static bool IsWithinStream(ByteStream eds, Int32 charCount)
+		private static bool IsWithinStream(EndianStream eds, Int32 charCount)
 		{
 			return charCount >= 0 && eds.Position + 2L * charCount <= eds.Length;
 		}
@@ -465,7 +466,7 @@ namespace App.Core
 		/// <summary>
 		/// Returns null if the data is 28 bytes or shorter.
 		/// </summary>
-		public static ImGearMetadataTree ReadThumbnail(ByteStream eds, ImGearMetadataFormats format, int tag)
+		public static ImGearMetadataTree ReadThumbnail(EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataTree thumbnailRoot = null;
 
@@ -542,7 +543,7 @@ namespace App.Core
 		}
 
 		public static ImGearMetadataLeaf ReadUnicodeAlphaNames(
-			ByteStream eds, ImGearMetadataFormats format, int tag)
+			EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataLeaf alphaBits = null;
 
@@ -570,7 +571,7 @@ namespace App.Core
 		}
 
 		public static ImGearMetadataLeaf ReadAlphaNames(
-			ByteStream eds, ImGearMetadataFormats format, int tag)
+			EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataLeaf alphaNames = null;
 
@@ -596,7 +597,7 @@ namespace App.Core
 		}
 
 		public static ImGearMetadataLeaf ReadTransparencyIndex(
-			ByteStream eds, ImGearMetadataFormats format, int tag)
+			EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataLeaf transparencyIndex = null;
 
@@ -619,7 +620,7 @@ namespace App.Core
 		}
 
 		public static ImGearMetadataTree ReadAlphaIdentifiers(
-			ByteStream eds, ImGearMetadataFormats format, int tag)
+			EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataTree alphaIdentifiersRoot = null;
 			
@@ -662,7 +663,7 @@ namespace App.Core
 		/// bytes.
 		/// </summary>
 		public static ImGearMetadataTree ReadRawBlock(
-			ByteStream eds, ImGearMetadataFormats format, int tag)
+			EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataTree iccProfileRoot = null;
 			
@@ -690,7 +691,7 @@ namespace App.Core
 		}
 
 		public static ImGearMetadataLeaf ReadCaption(
-			ByteStream eds, ImGearMetadataFormats format, int tag)
+			EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataLeaf caption = null;
 
@@ -721,7 +722,7 @@ namespace App.Core
 		}
 
 		public static ImGearMetadataLeaf ReadIccProfile(
-			ByteStream eds, ImGearMetadataFormats format, int tag)
+			EndianStream eds, ImGearMetadataFormats format, int tag)
 		{
 			ImGearMetadataLeaf iccProfile = null;
 

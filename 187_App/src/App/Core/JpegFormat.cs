@@ -1,4 +1,5 @@
-using c;
+using Codecs;
+using App.Metadata;
 using ImageGear.Formats;
 using TiffCodecs;
 
@@ -8,9 +9,9 @@ namespace App.Core
 	{
 		public class JfifThumbnailFormat : FormatBase
 		{
-			public class ThumbnailDecoder : DecoderBase2
+			public class ThumbnailDecoder : BasicFormatInfo
 			{
-				public void Read(ByteStream stream)
+				public void Read(EndianStream stream)
 				{
 					// Only extension codes 16, 17 and 19 are accepted; any other value is rejected
 					// through ImGearException with FormatNotSupported.
@@ -43,7 +44,7 @@ namespace App.Core
 					return result;
 				}
 
-				public void DecodeThumbnailPixels(global::ImageGear.Core.ImGearRasterPage page, ByteStream stream)
+				public void DecodeThumbnailPixels(global::ImageGear.Core.ImGearRasterPage page, EndianStream stream)
 				{
 					// Rewinds to the start so the JPEG decoder reads the thumbnail from its first
 					// byte, whatever the stream position before.

@@ -1,3 +1,4 @@
+using App.Metadata;
 using TiffCodecs;
 
 namespace App.Core
@@ -40,7 +41,7 @@ namespace App.Core
 			flushBytes = new ByteWriter(FlushMsbFirst);
 		}
 
-		public void Encode(byte[] data, ByteStream stream)
+		public void Encode(byte[] data, EndianStream stream)
 		{
 			bitPosition = 32;
 			ResetTable();
@@ -145,7 +146,7 @@ namespace App.Core
 			bitCount += codeSize;
 		}
 
-		private void FlushLsbFirst(ByteStream stream)
+		private void FlushLsbFirst(EndianStream stream)
 		{
 			while (bitCount >= 8)
 			{
@@ -162,7 +163,7 @@ namespace App.Core
 			bitBuffer |= code << bitPosition;
 		}
 
-		private void FlushMsbFirst(ByteStream stream)
+		private void FlushMsbFirst(EndianStream stream)
 		{
 			while (bitPosition <= 24)
 			{
@@ -175,6 +176,6 @@ namespace App.Core
 
 		private delegate void CodeWriter(uint Code);
 
-		private delegate void ByteWriter(ByteStream Stream);
+		private delegate void ByteWriter(EndianStream Stream);
 	}
 }

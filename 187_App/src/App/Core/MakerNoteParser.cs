@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.IO;
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -23,7 +24,7 @@ namespace App.Core
 		private int m_iTifHeaderOffset;
 		private int m_iMakerNoteDataOffset;
 		private int m_iOffsetToNextIFDPrefixed;
-		private ByteStream iS_;
+		private EndianStream iS_;
 
 		/// <summary>
 		/// Byte order of the caller's stream on entry; the constructor puts it back at the end,
@@ -137,7 +138,7 @@ namespace App.Core
 		/// <param name="stream">File stream used for reading of the MakerNote.</param>
 		/// <param name="MakerNoteDataOffset">Offset of the beginning of MakerNote data</param>
 		/// <param name="TIFFHeaderOffset">Offset of the beginning of the TIFF header of the MakerNote.</param>
-		public MakerNoteParser(object Data, ByteStream stream, int MakerNoteDataOffset, int TIFFHeaderOffset)
+		public MakerNoteParser(object Data, EndianStream stream, int MakerNoteDataOffset, int TIFFHeaderOffset)
 		{
 			// assume we don't know anything about MakerNote type
 			m_headerRecord = MakerNoteSignatureTable.SignatureRecords[MakerNoteSignatureTable.SignatureRecords.Length-1]; // unknown record
@@ -234,7 +235,7 @@ namespace App.Core
 		/// differs from the entries actually kept, marks the note UNKNOWN so that no subtree is
 		/// attached.
 		/// </summary>
-		void MetadataHelper(ByteStream stream)
+		void MetadataHelper(EndianStream stream)
 		{
 			ImGearMetadataFormats imgearMakerNoteIFDFormat = GetMakerNoteIFDFormat();
 
@@ -290,7 +291,7 @@ namespace App.Core
 		/// Parses an embedded TIFF header: a 2-byte byte-order mark, the value 42, then a 4-byte
 		/// IFD offset. Any mismatch or read failure marks the note UNKNOWN.
 		/// </summary>
-		void ParseIFDHeader(ByteStream stream)
+		void ParseIFDHeader(EndianStream stream)
 		{
 			byte []bHeader = new byte[2];
 			try
@@ -348,7 +349,7 @@ namespace App.Core
 			m_makerNoteData = (byte[])dataArray;
 			// Parses within a separate stream over the note bytes, starting at 0, so prefix reads
 			// do not move the file stream.
-			ByteStream iData = ByteStream.Create(m_makerNoteData, 0, dataArray.Length, IGStreamAccess.Read);
+			EndianStream iData = EndianStream.Create(m_makerNoteData, 0, dataArray.Length, IGStreamAccess.Read);
 
 			// set stream byte order to Tiff header byte order
 			iData.ByteOrder = iS_.ByteOrder;

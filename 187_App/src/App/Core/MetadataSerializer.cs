@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.Formats;
 using TiffCodecs;
@@ -65,7 +66,7 @@ namespace App.Core
 			/// Reads the record number, tag number and data length from the stream.
 			/// </summary>
 			/// <param name="stream"></param>
-			public void ReadHeader(ByteStream stream)
+			public void ReadHeader(EndianStream stream)
 			{
 				this.RecordNumber=stream.ReadByte();
 				TagNumber=stream.ReadByte();
@@ -429,7 +430,7 @@ namespace App.Core
 		/// <param name="format"></param>
 		/// <param name="tag"></param>
 		/// <returns></returns>
-		public static ImGearMetadataTree ReadMetadata(ByteStream stream, ImGearMetadataFormats format, int tag)
+		public static ImGearMetadataTree ReadMetadata(EndianStream stream, ImGearMetadataFormats format, int tag)
 		{
 			IGByteOrder bsave= stream.GetByteOrder();
 			// NAA records are big-endian. The caller's byte order is restored in the finally block

@@ -1,3 +1,4 @@
+using App.Metadata;
 namespace App.Core
 {
     /// <summary>
@@ -7,7 +8,7 @@ namespace App.Core
     internal class MmrEncoder : BilevelEncoderBase
     {
         #region Constructor
-        public MmrEncoder(TiffCodecs.ByteStream stream, bool bitsReversed, bool invertPixels, int RasterLength)
+        public MmrEncoder(EndianStream stream, bool bitsReversed, bool invertPixels, int RasterLength)
             : base(stream, bitsReversed, invertPixels, RasterLength)
         {
             this.rasterLength = RasterLength;
@@ -33,7 +34,7 @@ namespace App.Core
             this.FlushPartialByte();
         }
         public override void FinishEncoding(bool writeRTC) { }
-        public override void EncodeAndWriteRow(TiffCodecs.ByteStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip)
+        public override void EncodeAndWriteRow(EndianStream stream, int[] RunEndsRaster, int length, bool isLastRowInStrip)
         {
             if (this.invertPixels)
             {

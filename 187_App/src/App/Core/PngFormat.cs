@@ -2,11 +2,12 @@ using System;
 using TiffCodecs;
 using ImageGear.Core;
 using ImageGear.Formats;
-using c;
+using Codecs;
+using App.Metadata;
 
 namespace App.Core
 {
-	internal partial class PngFormat : FormatHandlerBase
+	internal partial class PngFormat : RasterFormatBase
 	{
 		private partial struct AT_PNGHEADER
 		{
@@ -54,7 +55,7 @@ namespace App.Core
 
 		private partial struct AT_PNG_WRITE_TRANSFER_DATA
 		{
-			public bool Configure(ByteStream ios_Img, ref AT_PNGHEADER lpHdr_Img, ImageGear.Core.ImGearDIB lpDIB_Img, int dwChunkSize, ColorConvertInfo convInfo)
+			public bool Configure(EndianStream ios_Img, ref AT_PNGHEADER lpHdr_Img, ImageGear.Core.ImGearDIB lpDIB_Img, int dwChunkSize, ConversionResult convInfo)
 			{
 				this.ios_Img = ios_Img;
 				this.lpHdr_Img = lpHdr_Img;
@@ -69,7 +70,7 @@ namespace App.Core
 			}
 		}
 
-		private partial class PngReadContainer : __n4e07408562bedb8b60ce05c1
+		private partial class PngReadContainer : FormatInfoBase
 		{
 			public override ImageGear.Formats.ImGearCompressions CommonCompression
 			{
@@ -85,7 +86,7 @@ namespace App.Core
 			}
 		}
 
-		private partial class PngWriteOptions : __n5feceb66ffc86f38d952786c
+		private partial class PngWriteOptions : FormatOptions
 		{
 			public PngWriteOptions()
 			{
@@ -111,7 +112,7 @@ namespace App.Core
 				lpDataBuff = null;
 			}
 
-			public bool Open(ByteStream InputStream, long dwBufferSize)
+			public bool Open(EndianStream InputStream, long dwBufferSize)
 			{
 				bool result = false;
 				Reset();
@@ -241,7 +242,7 @@ namespace App.Core
 				crc = (int)(crc ^ 0xFFFFFFFFL);
 			}
 
-			public int WriteTo(ByteStream ios_Img)
+			public int WriteTo(EndianStream ios_Img)
 			{
 				return WriteChunk(ios_Img, type, data, 0, length, crc);
 			}
@@ -255,7 +256,7 @@ namespace App.Core
 			return 0;
 		}
 
-		private static int WriteChunk(ByteStream ios_Img, byte[] ctype, byte[] chunk_data, int offset, int length, int crc)
+		private static int WriteChunk(EndianStream ios_Img, byte[] ctype, byte[] chunk_data, int offset, int length, int crc)
 		{
 			ios_Img.be(length);
 			ios_Img.Write(ctype, 0, 4);
@@ -278,7 +279,7 @@ namespace App.Core
 			r();
 		}
 
-		public override bool CanBeDetected(ByteStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			int num = sw.GetLength(0);
 			byte[] array = new byte[num];
@@ -297,7 +298,7 @@ namespace App.Core
 			return false;
 		}
 
-		public override int GetPageCount(ByteStream Stream, __n5feceb66ffc86f38d952786c FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, FormatOptions FrmtOptions)
 		{
 			return 1;
 		}
@@ -314,7 +315,7 @@ namespace App.Core
 			return (short)((uint)((int)iVal * (int)num) / 255u);
 		}
 
-		public override ImageGear.Core.ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 header)
+		public override ImageGear.Core.ImGearRasterPage CreatePage(FormatInfoBase header)
 		{
 			PngReadContainer container = (PngReadContainer)header;
 			ImageGear.Core.ImGearRasterPage result = null;
@@ -532,7 +533,7 @@ namespace App.Core
 			return result;
 		}
 
-		public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ByteStream stream, int PageNum, bool ReadMetaData, __n5feceb66ffc86f38d952786c FrmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, FormatOptions FrmtOptions)
 		{
 			ImageGear.Core.ImGearRGBQuad[] array = new ImageGear.Core.ImGearRGBQuad[256];
 			PngWriteOptions options = (PngWriteOptions)FrmtOptions;
@@ -546,7 +547,7 @@ namespace App.Core
 				int num = 1 << container.a.PNG_hdr.bit_depth;
 				ImageGear.Core.ImGearRGBQuad[] array2 = new ImageGear.Core.ImGearRGBQuad[num];
 				System.Array.Copy(array, 0, array2, 0, num);
-				((__n4e07408562bedb8b60ce05c1)container).a(array2);
+				((FormatInfoBase)container).a(array2);
 			}
 			return container;
 		}
@@ -571,7 +572,7 @@ namespace App.Core
 			png.res.Units = ImageGear.Core.ImGearResolutionUnits.PixelsPerInch;
 		}
 
-		private void ReadChunks(ByteStream stream, ref PngReadContainer innerHeader, ref AT_PNG_CHUNKS png, ImageGear.Core.ImGearRGBQuad[] array)
+		private void ReadChunks(EndianStream stream, ref PngReadContainer innerHeader, ref AT_PNG_CHUNKS png, ImageGear.Core.ImGearRGBQuad[] array)
 		{
 			ImageGear.Core.IGByteOrder iGByteOrder = stream.a();
 			stream.a(ImageGear.Core.IGByteOrder.MSB);
@@ -585,8 +586,8 @@ namespace App.Core
 			long position;
 			int num = 0;
 			string text = "";
-			((__n4e07408562bedb8b60ce05c1)innerHeader).a(new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 14));
-			png.Metadata = ((__n4e07408562bedb8b60ce05c1)innerHeader).a();
+			((FormatInfoBase)innerHeader).a(new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 14));
+			png.Metadata = ((FormatInfoBase)innerHeader).a();
 			try
 			{
 				do
@@ -737,7 +738,7 @@ namespace App.Core
 			stream.a(iGByteOrder);
 		}
 
-		private static bool IsChunkDataAvailable(ByteStream stream, int length)
+		private static bool IsChunkDataAvailable(EndianStream stream, int length)
 		{
 			if (length < 0 || length > int.MaxValue - 2)
 			{
@@ -754,7 +755,7 @@ namespace App.Core
 			return last >= 0;
 		}
 
-		private ImageGear.Core.ImGearMetadataTree ReadHeaderChunk(ByteStream file, ref PNGIMAGEHEADER hdr, byte[] rgPngData, int dwByteCnt, bool bReadMetaData)
+		private ImageGear.Core.ImGearMetadataTree ReadHeaderChunk(EndianStream file, ref PNGIMAGEHEADER hdr, byte[] rgPngData, int dwByteCnt, bool bReadMetaData)
 		{
 			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = null;
 			hdr.width = BinaryValueHelper.a(rgPngData, 0, ImageGear.Core.IGByteOrder.MSB);
@@ -843,7 +844,7 @@ namespace App.Core
 			pBackCoLot.PalIndex = 235;
 		}
 
-		private ImageGear.Core.ImGearMetadataTree ReadPhysChunk(ByteStream buff, ref PNGPHYDIM image_res, ref ImageGear.Core.ImGearResolution res, byte[] rgPngData, int dwByteCnt)
+		private ImageGear.Core.ImGearMetadataTree ReadPhysChunk(EndianStream buff, ref PNGPHYDIM image_res, ref ImageGear.Core.ImGearResolution res, byte[] rgPngData, int dwByteCnt)
 		{
 			image_res.xres = BinaryValueHelper.a(rgPngData, 0, ImageGear.Core.IGByteOrder.MSB);
 			image_res.yres = BinaryValueHelper.a(rgPngData, 4, ImageGear.Core.IGByteOrder.MSB);
@@ -860,13 +861,13 @@ namespace App.Core
 			return imGearMetadataTree;
 		}
 
-		private void ReadPaletteChunk(ByteStream stream, ref PNGIMAGEHEADER hdr, ImageGear.Core.ImGearRGBQuad[] array, byte[] rgPngData, int dwByteCnt, int chunkCrc)
+		private void ReadPaletteChunk(EndianStream stream, ref PNGIMAGEHEADER hdr, ImageGear.Core.ImGearRGBQuad[] array, byte[] rgPngData, int dwByteCnt, int chunkCrc)
 		{
 			ClearPalette(array);
 			DecodePalette(stream, array, hdr.bit_depth, dwByteCnt, rgPngData, chunkCrc);
 		}
 
-		private void DecodePalette(ByteStream file, ImageGear.Core.ImGearRGBQuad[] RGBQuadarray, int Bit_Depth, int buffer_ptr_size, byte[] stream_buffer, int chunkCrc)
+		private void DecodePalette(EndianStream file, ImageGear.Core.ImGearRGBQuad[] RGBQuadarray, int Bit_Depth, int buffer_ptr_size, byte[] stream_buffer, int chunkCrc)
 		{
 			file.a(ImageGear.Core.IGByteOrder.MSB);
 			int[] crcTable = new int[256];
@@ -919,7 +920,7 @@ namespace App.Core
 			return (int)num;
 		}
 
-		private void ReadTransparencyChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadTransparencyChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			byte[] array;
 			if (rgPngData.Length > dwDataLen)
@@ -967,7 +968,7 @@ namespace App.Core
 			}
 		}
 
-		private void ReadGammaChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadGammaChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			int num = 0;
 			if (dwDataLen < 4)
@@ -992,7 +993,7 @@ namespace App.Core
 			dwrPtr += 4;
 		}
 
-		private void ReadChromaticityChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadChromaticityChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = null;
 			if (rgPngData != null)
@@ -1031,7 +1032,7 @@ namespace App.Core
 			}
 		}
 
-		private void ReadSrgbChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadSrgbChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			if (png.bReadMetaData)
 			{
@@ -1039,7 +1040,7 @@ namespace App.Core
 			}
 		}
 
-		private void ReadIccChunk(ByteStream stream, int stream_offset, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadIccChunk(EndianStream stream, int stream_offset, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = null;
 			if (dwDataLen > 0)
@@ -1053,7 +1054,7 @@ namespace App.Core
 				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789694, text, ImageGear.Formats.ImGearNativeDataTypes.CHARARRAY, groupID: false));
 				byte[] outbuf = null;
 				int outnbytes = 0;
-				ByteStream stream2 = ByteStream.a(rgPngData, dwDataLen2 + 2, dwDataLen - dwDataLen2, ImageGear.Core.IGStreamAccess.Read);
+				EndianStream stream2 = EndianStream.a(rgPngData, dwDataLen2 + 2, dwDataLen - dwDataLen2, ImageGear.Core.IGStreamAccess.Read);
 				Inflate(stream2, 0, dwDataLen - dwDataLen2 - 2, ref outbuf, ref outnbytes);
 				if (outbuf != null)
 				{
@@ -1067,7 +1068,7 @@ namespace App.Core
 			}
 		}
 
-		private void ReadBackgroundChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadBackgroundChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			switch (png.PNG_hdr.color_type)
 			{
@@ -1112,7 +1113,7 @@ namespace App.Core
 			}
 		}
 
-		private void ReadSignificantBitsChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadSignificantBitsChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			byte[] array = new byte[dwDataLen];
 			System.Array.Copy(rgPngData, 0, array, 0, array.Length);
@@ -1122,15 +1123,15 @@ namespace App.Core
 			}
 		}
 
-		private void ReadSuggestedPaletteChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadSuggestedPaletteChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 		}
 
-		private void ReadHistogramChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadHistogramChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 		}
 
-		private void ReadTimeChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadTimeChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = null;
 			if (dwDataLen >= 7)
@@ -1150,7 +1151,7 @@ namespace App.Core
 			}
 		}
 
-		private void ReadTextChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadTextChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			byte[] array = new byte[80];
 			int num = 0;
@@ -1179,11 +1180,11 @@ namespace App.Core
 			}
 		}
 
-		private void SkipCustomChunk1(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void SkipCustomChunk1(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 		}
 
-		private void ReadScaleChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadScaleChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = null;
 			int num = 0;
@@ -1208,15 +1209,15 @@ namespace App.Core
 			}
 		}
 
-		private void SkipCustomChunk2(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void SkipCustomChunk2(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 		}
 
-		private void SkipCustomChunk3(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void SkipCustomChunk3(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 		}
 
-		private void ReadOffsetChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadOffsetChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			int num = 0;
 			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = null;
@@ -1245,15 +1246,15 @@ namespace App.Core
 			}
 		}
 
-		private void SkipCustomChunk4(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void SkipCustomChunk4(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 		}
 
-		private void SkipCustomChunk5(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void SkipCustomChunk5(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 		}
 
-		private void StoreUnknownChunk(ByteStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngChunkHdr, byte[] rgPngData, int dwDataLen)
+		private void StoreUnknownChunk(EndianStream stream, ref AT_PNG_CHUNKS png, byte[] rgPngChunkHdr, byte[] rgPngData, int dwDataLen)
 		{
 			int num = 0;
 			num = (((int)rgPngChunkHdr[0] << 24) | ((int)rgPngChunkHdr[1] << 16) | ((int)rgPngChunkHdr[2] << 8) | rgPngChunkHdr[3]);
@@ -1263,7 +1264,7 @@ namespace App.Core
 			}
 		}
 
-		private void ReadCompressedTextChunk(ByteStream stream, int stream_offset, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadCompressedTextChunk(EndianStream stream, int stream_offset, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			int num = 0;
 			byte[] array = new byte[80];
@@ -1306,7 +1307,7 @@ namespace App.Core
 			}
 		}
 
-		private void ReadInternationalTextChunk(ByteStream stream, int stream_offset, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
+		private void ReadInternationalTextChunk(EndianStream stream, int stream_offset, ref AT_PNG_CHUNKS png, byte[] rgPngData, int dwDataLen)
 		{
 			byte[] array = new byte[80];
 			int num = 0;
@@ -1370,7 +1371,7 @@ namespace App.Core
 			outnbytes = dwDataLen - num3;
 		}
 
-		private int Inflate(ByteStream stream, int stream_offset, int stream_length, ref byte[] outbuf, ref int outnbytes)
+		private int Inflate(EndianStream stream, int stream_offset, int stream_length, ref byte[] outbuf, ref int outnbytes)
 		{
 			int num = 0;
 			bool flag = false;
@@ -1448,7 +1449,7 @@ namespace App.Core
 			return num;
 		}
 
-		public override void DecodePixels(ImageGear.Core.ImGearRasterPage inPage, ByteStream stream, __n4e07408562bedb8b60ce05c1 inHeader)
+		public override void DecodePixels(ImageGear.Core.ImGearRasterPage inPage, EndianStream stream, FormatInfoBase inHeader)
 		{
 			PngReadContainer container = (PngReadContainer)inHeader;
 			ImageGear.Core.ImGearDIB dib = inPage.DIB;
@@ -1459,7 +1460,7 @@ namespace App.Core
 			}
 		}
 
-		private int DecodeImage(ByteStream ios_Img, ref PNGIMAGEHEADER IMAGEHEADER, ref AT_PNG_CHUNKS png_header, ref ImageGear.Core.ImGearDIB lpDIB_Img)
+		private int DecodeImage(EndianStream ios_Img, ref PNGIMAGEHEADER IMAGEHEADER, ref AT_PNG_CHUNKS png_header, ref ImageGear.Core.ImGearDIB lpDIB_Img)
 		{
 			PNG_RECT[] passes = new PNG_RECT[8];
 			short pass = 0;
@@ -1823,7 +1824,7 @@ namespace App.Core
 			return num;
 		}
 
-		private static int InitInflate(ByteStream stream, ref DeflateCodec.DeflateState pInfo)
+		private static int InitInflate(EndianStream stream, ref DeflateCodec.DeflateState pInfo)
 		{
 			byte one_bit_val = 0;
 			byte one_bit_val2 = 0;
@@ -1879,7 +1880,7 @@ namespace App.Core
 			return num;
 		}
 
-		internal static int ReadRow(ByteStream stream, ref DeflateCodec.DeflateState pInfo, ref byte[] outbuf, int outnbytes)
+		internal static int ReadRow(EndianStream stream, ref DeflateCodec.DeflateState pInfo, ref byte[] outbuf, int outnbytes)
 		{
 			long nValue = 0L;
 			int num = 0;
@@ -2561,7 +2562,7 @@ namespace App.Core
 			}
 		}
 
-		private int Encode(ByteStream ios_Img, ImageGear.Core.ImGearPage outPage, ref AT_PNGHEADER png_info, PngWriteOptions pngEncodeInfo, ColorConvertInfo convInfo, ImageGear.Core.ImGearDIB lpDIB_Img)
+		private int Encode(EndianStream ios_Img, ImageGear.Core.ImGearPage outPage, ref AT_PNGHEADER png_info, PngWriteOptions pngEncodeInfo, ConversionResult convInfo, ImageGear.Core.ImGearDIB lpDIB_Img)
 		{
 			int num3 = 0;
 			int num5 = 0;
@@ -2666,7 +2667,7 @@ namespace App.Core
 			int nBytesOut = 0;
 			short num2 = 0;
 			byte[] array2 = new byte[4];
-			ByteStream stream = ByteStream.a(array, 0, array.Length, ImageGear.Core.IGStreamAccess.Write);
+			EndianStream stream = EndianStream.a(array, 0, array.Length, ImageGear.Core.IGStreamAccess.Write);
 			stream.a(ImageGear.Core.IGByteOrder.MSB);
 			DeflateCodec.DeflateState pInfo = new DeflateCodec.DeflateState();
 			pInfo.Empty();
@@ -2773,7 +2774,7 @@ namespace App.Core
 			}
 		}
 
-		private static int AddMetadataChunks(ref AT_PNGHEADER png_info, PngWriteOptions pngEncodeInfo, ImageGear.Core.ImGearPage inPage, ColorConvertInfo convInfo)
+		private static int AddMetadataChunks(ref AT_PNGHEADER png_info, PngWriteOptions pngEncodeInfo, ImageGear.Core.ImGearPage inPage, ConversionResult convInfo)
 		{
 			int result = 0;
 			a(ref png_info.list, convInfo, inPage);

@@ -1,3 +1,4 @@
+using App.Metadata;
 using ImageGear.Core;
 using TiffCodecs;
 
@@ -14,7 +15,7 @@ namespace App.Core
 			state.State = AbsoluteCode;
 		}
 
-		public override void ReadAndDecodeRow(ByteStream stream, byte[] buffer, int offset, int uncompressedLength)
+		public override void ReadAndDecodeRow(EndianStream stream, byte[] buffer, int offset, int uncompressedLength)
 		{
 			int decoded = 0;
 			int position = offset;

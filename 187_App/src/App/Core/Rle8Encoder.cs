@@ -1,3 +1,4 @@
+using App.Metadata;
 using TiffCodecs;
 
 namespace App.Core
@@ -12,11 +13,11 @@ namespace App.Core
 			lastLine = lastLineToProcessNumber;
 		}
 
-		public override void EncodeAndWriteRow(ByteStream stream, byte[] buffer, int offset, int length)
+		public override void EncodeAndWriteRow(EndianStream stream, byte[] buffer, int offset, int length)
 		{
 		}
 
-		public void EncodeRow(ByteStream stream, byte[] source, int offset, int length, int lineNumber)
+		public void EncodeRow(EndianStream stream, byte[] source, int offset, int length, int lineNumber)
 		{
 			byte[] pixels = CopyRowSegment(source, offset, length);
 			int start, end;

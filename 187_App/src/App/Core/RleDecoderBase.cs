@@ -1,3 +1,4 @@
+using App.Metadata;
 using Codecs;
 using TiffCodecs;
 
@@ -20,7 +21,7 @@ namespace App.Core
 		{
 		}
 
-		public override void ReadAndDecodeRow(ByteStream stream, byte[] buffer, int offset, int uncompressedLength)
+		public override void ReadAndDecodeRow(EndianStream stream, byte[] buffer, int offset, int uncompressedLength)
 		{
 		}
 

@@ -1,3 +1,4 @@
+using App.Metadata;
 using Codecs;
 using TiffCodecs;
 
@@ -48,7 +49,7 @@ namespace App.Core
 			return segment;
 		}
 
-		public override void EncodeAndWriteRow(ByteStream stream, byte[] buffer, int offset, int length)
+		public override void EncodeAndWriteRow(EndianStream stream, byte[] buffer, int offset, int length)
 		{
 		}
 	}

@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.Collections;
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -10,7 +11,7 @@ namespace App.Core
 	/// <summary>
 	/// Header definition, details-handling and basic-methods for the TIFF format.
 	/// </summary>
-	internal partial class TiffCodec : global::c.FormatHandlerBase
+	internal partial class TiffCodec : Codecs.RasterFormatBase
 	{
 		static ImGearNativeDataTypes ChangeDataType(TiffDataTypes type)
 		{
@@ -463,7 +464,7 @@ namespace App.Core
 			return result;
 		}
 
-		StripCodec CreateStripCodec(StripCodecType type, ImGearDIB dib, TiffHeader header, ByteStream stream, global::c.y info)
+		StripCodec CreateStripCodec(StripCodecType type, ImGearDIB dib, TiffHeader header, EndianStream stream, Codecs.RowDecoder info)
 		{
 			foreach (object item in ie)
 			{
@@ -507,13 +508,13 @@ namespace App.Core
 			RegisterTileCodec(new JpegWriteCodecFactory());
 		}
 
-		public override bool CanBeDetected(ByteStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL, "Wrong overload has been called. Use overload that has DetectData parameter.");
 			return false;
 		}
 
-		public override bool CanBeDetected(ByteStream stream, ref IGDetectData DetectData)
+		public override bool CanBeDetected(EndianStream stream, ref IGDetectData DetectData)
 		{
 			bool detected = false;
 
@@ -542,7 +543,7 @@ namespace App.Core
 			return detected;
 		}
 
-		public override int GetPageCount(ByteStream stream, global::c.__n5feceb66ffc86f38d952786c FrmtOptions)
+		public override int GetPageCount(EndianStream stream, Codecs.FormatOptions FrmtOptions)
 		{
 			TiffFileReader reader = new TiffFileReader();
 			stream.Seek(0, IGSeekOrigin.BEGIN);
@@ -551,7 +552,7 @@ namespace App.Core
 			return reader.cb();
 		}
 
-		public override global::c.__nef2d127de37b942baad06145 DecodeDocumentHeader(ByteStream stream, bool readMetaData, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+		public override Codecs.PageCollectionBase DecodeDocumentHeader(EndianStream stream, bool readMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			TiffFileReader reader = new TiffFileReader();
 			reader.Read(stream, true);
@@ -560,7 +561,7 @@ namespace App.Core
 			return reader;
 		}
 
-		public ImGearMetadataTree ReadMetadataTree(ByteStream stream, long offset)
+		public ImGearMetadataTree ReadMetadataTree(EndianStream stream, long offset)
 		{
 			stream.Seek(offset, IGSeekOrigin.BEGIN);
 
@@ -587,7 +588,7 @@ namespace App.Core
 			return (ImGearMetadataTree)((ImGearMetadataNode)header.a()).Clone();
 		}
 
-		void ApplyByteOrder(ImGearMetadataTree metadata, ByteStream stream)
+		void ApplyByteOrder(ImGearMetadataTree metadata, EndianStream stream)
 		{
 			if (metadata != null)
 			{
@@ -607,15 +608,15 @@ namespace App.Core
 			}
 		}
 
-		public override global::c.__n4e07408562bedb8b60ce05c1 DecodeHeader(ByteStream stream, int PageNum, bool ReadMetaData, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+		public override Codecs.FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL, "Wrong overload has been called. Use overload that has DetectData parameter.");
 			return null;
 		}
 
-		public override global::c.__n4e07408562bedb8b60ce05c1 DecodeHeader(ByteStream stream, int PageNum, bool ReadMetaData, global::c.__n5feceb66ffc86f38d952786c frmtOptions, IGDetectData DetectData, ImGearLoadOptions loadOptions)
+		public override Codecs.FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions, IGDetectData DetectData, ImGearLoadOptions loadOptions)
 		{
-			global::c.__n4e07408562bedb8b60ce05c1 header = null;
+			Codecs.FormatInfoBase header = null;
 
 			if (DetectData.Metadata != null && PageNum == 0 && DetectData.Metadata.Child is ImGearMetadataTree && ((ImGearMetadataNode)DetectData.Metadata).Format == ImGearMetadataFormats.TIF)
 			{
@@ -646,7 +647,7 @@ namespace App.Core
 			return header;
 		}
 
-		public override void DecodeTile(ImGearRasterPage page, ByteStream stream, global::c.__n4e07408562bedb8b60ce05c1 header, IImGearPoint TileIndexes)
+		public override void DecodeTile(ImGearRasterPage page, EndianStream stream, Codecs.FormatInfoBase header, IImGearPoint TileIndexes)
 		{
 			TiffHeader tiffHeader = (TiffHeader)header;
 
@@ -686,7 +687,7 @@ namespace App.Core
 			}
 		}
 
-		public override ImGearSize GetImageDimensions(global::c.__n4e07408562bedb8b60ce05c1 header)
+		public override ImGearSize GetImageDimensions(Codecs.FormatInfoBase header)
 		{
 			ImGearSize size = default(ImGearSize);
 			size.cX = size.cY = 0;
@@ -701,7 +702,7 @@ namespace App.Core
 			return size;
 		}
 
-		public override ImGearSize GetTileDimensions(global::c.__n4e07408562bedb8b60ce05c1 header)
+		public override ImGearSize GetTileDimensions(Codecs.FormatInfoBase header)
 		{
 			ImGearSize size = default(ImGearSize);
 			size.cX = size.cY = 0;
@@ -716,12 +717,12 @@ namespace App.Core
 			return size;
 		}
 
-		public override bool IsTiled(global::c.__n4e07408562bedb8b60ce05c1 header)
+		public override bool IsTiled(Codecs.FormatInfoBase header)
 		{
 			return header is TiffHeader && ((TiffHeader)header).Tiled;
 		}
 
-		public global::c.__n4e07408562bedb8b60ce05c1 CreateHeaderFromMetadata(ByteStream stream, global::c.__n5feceb66ffc86f38d952786c options, ImGearMetadataTree metadata)
+		public Codecs.FormatInfoBase CreateHeaderFromMetadata(EndianStream stream, Codecs.FormatOptions options, ImGearMetadataTree metadata)
 		{
 			TiffHeader header = new TiffHeader();
 			header.a((ImGearMetadataTree)((ImGearMetadataNode)metadata).Clone());
@@ -731,7 +732,7 @@ namespace App.Core
 			return header;
 		}
 
-		public global::c.__n4e07408562bedb8b60ce05c1 ReadPageHeader(ByteStream stream, global::c.__n5feceb66ffc86f38d952786c options, ImGearLoadOptions loadOptions)
+		public Codecs.FormatInfoBase ReadPageHeader(EndianStream stream, Codecs.FormatOptions options, ImGearLoadOptions loadOptions)
 		{
 			TiffHeader header = new TiffHeader();
 			header.Read(stream, (TiffOptions)options, loadOptions);
@@ -739,7 +740,7 @@ namespace App.Core
 			return header;
 		}
 
-		public override void DecodePixels(ImGearRasterPage page, ByteStream stream, global::c.__n4e07408562bedb8b60ce05c1 UniHdr)
+		public override void DecodePixels(ImGearRasterPage page, EndianStream stream, Codecs.FormatInfoBase UniHdr)
 		{
 			TiffHeader header = (TiffHeader)UniHdr;
 			ImGearDIB dib = ((ImGearPage)page).DIB;
@@ -747,7 +748,7 @@ namespace App.Core
 			switch (header.Compression)
 			{
 				case ImGearTIFFCompression.Uncompressed:
-					codec = CreateStripCodec(StripCodecType.Simple, dib, header, stream, new global::c.z());
+					codec = CreateStripCodec(StripCodecType.Simple, dib, header, stream, new Codecs.StreamRowDecoder());
 					break;
 				case ImGearTIFFCompression.Packbits:
 					// Supporting Wang broken "encoding"
@@ -756,7 +757,7 @@ namespace App.Core
 					{
 						reverseBits = true;
 					}
-					codec = CreateStripCodec(StripCodecType.Simple, dib, header, stream, new global::c.bb(reverseBits, stream.a()));
+					codec = CreateStripCodec(StripCodecType.Simple, dib, header, stream, new Codecs.ByteOrderRunLengthDecoder(reverseBits, stream.a()));
 					break;
 				case ImGearTIFFCompression.CCITT_1D:
 				case ImGearTIFFCompression.GROUP_3:
@@ -788,18 +789,18 @@ namespace App.Core
 			}
 		}
 
-		public global::c.__n4e07408562bedb8b60ce05c1 ReadHeaderFromMetadata(ByteStream stream, ImGearMetadataTree metadata, int tiffStartOffset)
+		public Codecs.FormatInfoBase ReadHeaderFromMetadata(EndianStream stream, ImGearMetadataTree metadata, int tiffStartOffset)
 		{
 			TiffHeader header = new TiffHeader();
 
-			global::c.__n5feceb66ffc86f38d952786c options = new TiffOptions();
+			Codecs.FormatOptions options = new TiffOptions();
 			header.Read(stream, options, metadata, tiffStartOffset);
 			header.options = (TiffOptions)options;
 
 			return header;
 		}
 
-		internal static bool IsJpegMarkerAt(ByteStream stream, int offset)
+		internal static bool IsJpegMarkerAt(EndianStream stream, int offset)
 		{
 			bool isSoi = false;
 			//save the current position
@@ -878,7 +879,7 @@ namespace App.Core
 			return buffer;
 		}
 
-		static void LoadStrips(ImGearDIB dib, ByteStream stream, TiffHeader header, StripCodec codec)
+		static void LoadStrips(ImGearDIB dib, EndianStream stream, TiffHeader header, StripCodec codec)
 		{
 			int stripCount = header.StripOffsets.GetLength(0);
 			bool planar = header.PlanarConfig == TiffPlanarConfigurations.PLANAR;
@@ -1159,7 +1160,7 @@ namespace App.Core
 				// reverse the bit order of every byte
 				for (int i = 0; i < length; i++)
 				{
-					data[offset + i] = global::c.BitReverseTable.a[(int)data[offset + i]];
+					data[offset + i] = App.Metadata.ByteTranslation.a[(int)data[offset + i]];
 				}
 			}
 		}
@@ -1179,12 +1180,12 @@ namespace App.Core
 			{
 				for (int i = 0; i < dib.Width; i++)
 				{
-					data[i] = global::c.BitReverseTable.a[(int)data[i]];
+					data[i] = App.Metadata.ByteTranslation.a[(int)data[i]];
 				}
 			}
 		}
 
-		public override ImGearRasterPage CreatePage(global::c.__n4e07408562bedb8b60ce05c1 formatHeader)
+		public override ImGearRasterPage CreatePage(Codecs.FormatInfoBase formatHeader)
 		{
 			TiffHeader header = (TiffHeader)formatHeader;
 			ImGearRasterPage page = null;
@@ -1758,7 +1759,7 @@ namespace App.Core
 		/// <param name="page"> - the page to write out</param>
 		/// <param name="stream"> - the output stream to write to</param>
 		/// <param name="pageNum"> - the number of the page in this set of pages</param>
-		public override void WritePage(ImGearRasterPage page, ByteStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
 			TiffOptions options = (TiffOptions)frmtOptions;
 
@@ -1811,7 +1812,7 @@ namespace App.Core
 				ImGearRasterPage thumbnail = null;
 				if (saveOptions != null)
 				{
-					thumbnail = global::c.FormatHandlerBase.a((ImGearPage)page, saveOptions.Thumbnail);
+					thumbnail = Codecs.RasterFormatBase.a((ImGearPage)page, saveOptions.Thumbnail);
 				}
 				if (thumbnail != null)
 				{
@@ -1826,17 +1827,17 @@ namespace App.Core
 			}
 		}
 
-		public int WritePageImage(ImGearRasterPage page, ByteStream stream, int pageNum, int pageCount, ImGearCompressions compression, global::c.__n5feceb66ffc86f38d952786c frmtOptions, int tiffStartOffset, bool addAuxiliaryMetadata, ImGearSaveOptions saveOptions)
+		public int WritePageImage(ImGearRasterPage page, EndianStream stream, int pageNum, int pageCount, ImGearCompressions compression, Codecs.FormatOptions frmtOptions, int tiffStartOffset, bool addAuxiliaryMetadata, ImGearSaveOptions saveOptions)
 		{
 			TiffOptions options = (TiffOptions)frmtOptions;
 
 			int ifdOffset;
-			global::c.ColorConvertInfo convInfo;
+			Codecs.ConversionResult convInfo;
 
 			if (compression == ImGearCompressions.JPEG)
 			{
 				JpegFormat2 jpegFormat = (JpegFormat2)ImGearFileFormats.Filters.Get(ImGearFormats.JPG);
-				JpegFormat2.JpegOptions jpegOptions = (JpegFormat2.JpegOptions)((global::c.IOptionsProvider)jpegFormat).GetOptions();
+				JpegFormat2.JpegOptions jpegOptions = (JpegFormat2.JpegOptions)((Codecs.ImageFormatBase)jpegFormat).GetOptions();
 				JpegFormat.aa jpegSaveOptions = new JpegFormat.aa(jpegOptions);
 				jpegSaveOptions.Allow32bit = false;
 
@@ -1975,7 +1976,7 @@ namespace App.Core
 			return options.SaveExif || (options.SaveExistingExif && ExifMetadataHandler.HasExifTags(metadata));
 		}
 
-		void WriteIfds(ByteStream stream, ImGearMetadataTree mainIfd, ImGearMetadataTree exifIfd, ImGearMetadataTree interopIfd, ImGearMetadataTree gpsIfd, int tiffStartOffset)
+		void WriteIfds(EndianStream stream, ImGearMetadataTree mainIfd, ImGearMetadataTree exifIfd, ImGearMetadataTree interopIfd, ImGearMetadataTree gpsIfd, int tiffStartOffset)
 		{
 			if (mainIfd != null)
 			{
@@ -1995,7 +1996,7 @@ namespace App.Core
 			}
 		}
 
-		void LinkIfd(ByteStream stream, int pageNum, int pageCount, int ifdOffset, ImGearSavingModes saveMode)
+		void LinkIfd(EndianStream stream, int pageNum, int pageCount, int ifdOffset, ImGearSavingModes saveMode)
 		{
 			bool firstPage = pageNum == 0;
 			stream.Seek(4, IGSeekOrigin.BEGIN);
@@ -2059,7 +2060,7 @@ namespace App.Core
 		/// <param name="pageNum"> - the number of the page in this set of pages</param>
 		/// <param name="pageCount">  - the number of pages in this set of pages</param>
 		/// <param name="saveMode"> - getting called from "insert" or regular "save"</param>
-		void UpdatePageNumbers(ByteStream stream, int pageNum, int pageCount, ImGearSavingModes saveMode)
+		void UpdatePageNumbers(EndianStream stream, int pageNum, int pageCount, ImGearSavingModes saveMode)
 		{
 			int totalPages;
 			if (saveMode == ImGearSavingModes.INSERT)
@@ -2089,7 +2090,7 @@ namespace App.Core
 			}
 		}
 
-		TileCodec CreateTileCodec(StripCodecType type, ImGearDIB dib, TiffHeader header, ByteStream stream, global::c.ColorConvertInfo convInfo, global::c.bd writer)
+		TileCodec CreateTileCodec(StripCodecType type, ImGearDIB dib, TiffHeader header, EndianStream stream, Codecs.ConversionResult convInfo, Codecs.RowEncoder writer)
 		{
 			foreach (object item in ig)
 			{
@@ -2108,7 +2109,7 @@ namespace App.Core
 			ig.Add(factory);
 		}
 
-		public override global::c.DecoderBase2 DecodeThumbnailHeader(ByteStream stream, int pageNum, bool readMetaData, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+		public override Codecs.BasicFormatInfo DecodeThumbnailHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			ExifMetadataHandler.ThumbnailDecoder thumbnail = null;
 			TiffFileReader reader = new TiffFileReader();
@@ -2137,7 +2138,7 @@ namespace App.Core
 			return thumbnail;
 		}
 
-		public override ImGearRasterPage CreateThumbnailPage(global::c.DecoderBase2 UniHdr)
+		public override ImGearRasterPage CreateThumbnailPage(Codecs.BasicFormatInfo UniHdr)
 		{
 			if (UniHdr is ExifMetadataHandler.ThumbnailDecoder)
 			{
@@ -2146,7 +2147,7 @@ namespace App.Core
 			return null;
 		}
 
-		public override void DecodeThumbnailPixels(ImGearRasterPage page, ByteStream stream, global::c.DecoderBase2 UniHdr)
+		public override void DecodeThumbnailPixels(ImGearRasterPage page, EndianStream stream, Codecs.BasicFormatInfo UniHdr)
 		{
 			if (UniHdr is ExifMetadataHandler.ThumbnailDecoder)
 			{
@@ -2222,7 +2223,7 @@ namespace App.Core
 			}
 		}
 
-		public partial class TiffFileReader : global::c.__nef2d127de37b942baad06145
+		public partial class TiffFileReader : Codecs.PageCollectionBase
 		{
 			public TiffFileReader()
 			{
@@ -2244,12 +2245,12 @@ namespace App.Core
 				this.c = 42;
 			}
 
-			public void Read(ByteStream stream, bool SkipNonImagePages)
+			public void Read(EndianStream stream, bool SkipNonImagePages)
 			{
 				Read(stream, SkipNonImagePages, int.MaxValue);
 			}
 
-			public void ReadHeader(ByteStream stream)
+			public void ReadHeader(EndianStream stream)
 			{
 				// Headers are always two bytes, so endianness doesn't matter
 				stream.a(IGByteOrder.INTEL);
@@ -2269,7 +2270,7 @@ namespace App.Core
 				this.c = stream.a();
 			}
 
-			public void Read(ByteStream stream, bool SkipNonImagePages, int MaxPagesToParse)
+			public void Read(EndianStream stream, bool SkipNonImagePages, int MaxPagesToParse)
 			{
 				ReadHeader(stream);
 
@@ -2283,7 +2284,7 @@ namespace App.Core
 				}
 			}
 
-			int[] ReadPageOffsets(ByteStream stream, bool skipNonImagePages, bool allowThumbnail, bool allowAlpha, int maxPages)
+			int[] ReadPageOffsets(EndianStream stream, bool skipNonImagePages, bool allowThumbnail, bool allowAlpha, int maxPages)
 			{
 				uint ifdOffset = (uint)stream.b9();
 
@@ -2335,7 +2336,7 @@ namespace App.Core
 				base.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 59938, this.c, ImGearNativeDataTypes.INT16U, true));
 			}
 
-			public void Write(ByteStream stream)
+			public void Write(EndianStream stream)
 			{
 				// set the stream byte order to the one of the header
 				IGByteOrder byteOrder = (this.b == 18761 ? IGByteOrder.INTEL : IGByteOrder.MOTOROLA);
@@ -2353,7 +2354,7 @@ namespace App.Core
 		/// <summary>
 		/// TIFF page header
 		/// </summary>
-		public partial class TiffHeader : global::c.__n4e07408562bedb8b60ce05c1
+		public partial class TiffHeader : Codecs.FormatInfoBase
 		{
 			/// <summary>
 			/// Looks up a leaf in the metadata tree or returns null
@@ -2372,7 +2373,7 @@ namespace App.Core
 				return base.a().Children.LookUp((int)tag);
 			}
 
-			void ReadExifIfd(ByteStream stream, int tiffStartOffset)
+			void ReadExifIfd(EndianStream stream, int tiffStartOffset)
 			{
 				ImGearMetadataNode exifNode = base.a().Children.LookUp(34665);
 				if (exifNode != null && exifNode is ImGearMetadataLeaf)
@@ -2390,7 +2391,7 @@ namespace App.Core
 				}
 			}
 
-			void ExpandTag(ByteStream stream, ImGearTIFTagIDs tag)
+			void ExpandTag(EndianStream stream, ImGearTIFTagIDs tag)
 			{
 				ImGearMetadataNode node = base.a().Children.LookUp((int)tag);
 				byte[] data;
@@ -2464,7 +2465,7 @@ namespace App.Core
 							if (leaf.Data is Array)
 							{
 								data = (byte[])leaf.Data;
-								ByteStream resourceStream = ByteStream.a(data, 0, data.Length, IGStreamAccess.ReadOnly);
+								EndianStream resourceStream = EndianStream.a(data, 0, data.Length, IGStreamAccess.ReadOnly);
 								ImGearMetadataTree resources = ImageResourceCodec.ReadImageResources(resourceStream, ImGearMetadataFormats.TIF, 34377, data.Length);
 								if (resources != null)
 								{
@@ -2477,7 +2478,7 @@ namespace App.Core
 							if (leaf.Data is byte[])
 							{
 								data = (byte[])leaf.Data;
-								ByteStream iptcStream = ByteStream.a(data, 0, data.Length, IGStreamAccess.ReadOnly);
+								EndianStream iptcStream = EndianStream.a(data, 0, data.Length, IGStreamAccess.ReadOnly);
 								ImGearMetadataTree iptc = MetadataSerializer.ReadMetadata(iptcStream, ImGearMetadataFormats.TIF, 33723);
 								if (iptc != null)
 								{
@@ -2516,7 +2517,7 @@ namespace App.Core
 				return found;
 			}
 
-			void ReadIfdMetadata(ByteStream stream, TiffOptions options, ImGearLoadOptions loadOptions, TiffIfd ifd)
+			void ReadIfdMetadata(EndianStream stream, TiffOptions options, ImGearLoadOptions loadOptions, TiffIfd ifd)
 			{
 				int subIfd = -1;
 
@@ -2567,12 +2568,12 @@ namespace App.Core
 				return null;
 			}
 
-			public void ReadMetadata(ByteStream stream, TiffOptions options, ImGearLoadOptions loadOptions, int IFDStartOffset)
+			public void ReadMetadata(EndianStream stream, TiffOptions options, ImGearLoadOptions loadOptions, int IFDStartOffset)
 			{
 				ReadIfdMetadata(stream, options, loadOptions, new TiffIfd(IFDStartOffset));
 			}
 
-			public void ReadMetadata(ByteStream stream, TiffOptions options, ImGearLoadOptions loadOptions)
+			public void ReadMetadata(EndianStream stream, TiffOptions options, ImGearLoadOptions loadOptions)
 			{
 				ReadIfdMetadata(stream, options, loadOptions, new TiffIfd());
 			}
@@ -2595,7 +2596,7 @@ namespace App.Core
 				return offsets;
 			}
 
-			void DetectJpegType(ByteStream stream)
+			void DetectJpegType(EndianStream stream)
 			{
 				if (Compression == ImGearTIFFCompression.JPEG && stream != null)
 				{
@@ -2623,7 +2624,7 @@ namespace App.Core
 			/// <summary>
 			/// Computes page dimensions, samples per pixel, sample depth, compression type, palette type
 			/// </summary>
-			public void InitHeaderFields(ByteStream stream, TiffOptions options)
+			public void InitHeaderFields(EndianStream stream, TiffOptions options)
 			{
 				if (HasJpegInterchangeFormat())
 				{
@@ -2653,14 +2654,14 @@ namespace App.Core
 			/// <param name="stream">the datastream to read</param>
 			/// <param name="options">the options to read it with</param>
 			/// <param name="loadOptions">the load options to read it with</param>
-			public void Read(ByteStream stream, TiffOptions options, ImGearLoadOptions loadOptions)
+			public void Read(EndianStream stream, TiffOptions options, ImGearLoadOptions loadOptions)
 			{
 				ReadMetadata(stream, options, loadOptions);
 
 				InitHeaderFields(stream, options);
 			}
 
-			public void Read(ByteStream stream, global::c.__n5feceb66ffc86f38d952786c frmtOptions, ImGearMetadataTree metadata, int tiffStartOffset)
+			public void Read(EndianStream stream, Codecs.FormatOptions frmtOptions, ImGearMetadataTree metadata, int tiffStartOffset)
 			{
 				base.a(metadata);
 				InitFieldsFromMetadata((TiffOptions)frmtOptions, stream);
@@ -2675,7 +2676,7 @@ namespace App.Core
 				}
 			}
 
-			public void InitFieldsFromMetadata(TiffOptions options, ByteStream stream)
+			public void InitFieldsFromMetadata(TiffOptions options, EndianStream stream)
 			{
 				ImGearMetadataLeaf leaf = LookUpTag(ImGearTIFTagIDs.COMPRESSION);
 				if (leaf == null)
@@ -3275,7 +3276,7 @@ namespace App.Core
 				return names;
 			}
 
-			internal void ReadJpegInterchangeTables(ByteStream stream, int tiffStartOffset)
+			internal void ReadJpegInterchangeTables(EndianStream stream, int tiffStartOffset)
 			{
 				if (JPEGInterchangeFormat != 0)
 				{
@@ -3655,7 +3656,7 @@ namespace App.Core
 			}
 
 			// moves the header fields into the metadata
-			public void CopyFieldsToMetadata(global::c.ColorConvertInfo convInfo)
+			public void CopyFieldsToMetadata(Codecs.ConversionResult convInfo)
 			{
 				SetTag(ImGearTIFTagIDs.IMAGE_WIDTH, Width, ImGearNativeDataTypes.INT32U);
 				SetTag(ImGearTIFTagIDs.IMAGE_LENGTH, Height, ImGearNativeDataTypes.INT32U);
@@ -4335,7 +4336,7 @@ namespace App.Core
 				}
 			}
 
-			public void UpdateFromSubIFD(ByteStream stream, int SubIFDNumber)
+			public void UpdateFromSubIFD(EndianStream stream, int SubIFDNumber)
 			{
 				TiffIFDEntry tempEntry = LookUpEntry(330);
 				if (tempEntry.Tag == 330 && SubIFDNumber > 0)
@@ -4389,7 +4390,7 @@ namespace App.Core
 			}
 
 			//reads an IFD
-			public void Read(ByteStream stream)
+			public void Read(EndianStream stream)
 			{
 				ip = (ushort)stream.a(); //size in entries
 				if (ip > c_MaxTagCount) // Obvious stream damage
@@ -4427,7 +4428,7 @@ namespace App.Core
 			}
 
 			//skips an IFD, useful for loading tiff images with large amounts of IFDs
-			public static int SkipIFD(ByteStream stream)
+			public static int SkipIFD(EndianStream stream)
 			{
 				int numEntries = stream.a();
 				if (numEntries > c_MaxTagCount) // Obvious stream damage
@@ -4444,7 +4445,7 @@ namespace App.Core
 			/// Assumes that the stream position is at the start of the IFD entries.
 			/// Overwrites an existing tag - assumes that the type has NOT changed.
 			/// </summary>
-			public static int OverwriteTag(ByteStream stream, ImGearTIFTagIDs tag, TiffDataTypes type, int count, object data)
+			public static int OverwriteTag(EndianStream stream, ImGearTIFTagIDs tag, TiffDataTypes type, int count, object data)
 			{
 				TiffIFDEntry tempEntry = default(TiffIFDEntry);
 				int numEntries = stream.a();
@@ -4479,7 +4480,7 @@ namespace App.Core
 				return nextIFD;
 			}
 
-			int GetReadableSize(ByteStream stream, TiffIFDEntry entry, ref int size)
+			int GetReadableSize(EndianStream stream, TiffIFDEntry entry, ref int size)
 			{
 				int requestedSize = size;
 				int valueSize = ImGearNativeDataTypeHelper.GetValueSize(ChangeDataType((TiffDataTypes)(ushort)entry.Type));
@@ -4529,7 +4530,7 @@ namespace App.Core
 				return format;
 			}
 
-			ImGearMetadataTree ReadSubIfd(ByteStream stream, int tag, int offset)
+			ImGearMetadataTree ReadSubIfd(EndianStream stream, int tag, int offset)
 			{
 				ImGearMetadataTree result = null;
 				stream.Seek(offset, IGSeekOrigin.BEGIN);
@@ -4556,7 +4557,7 @@ namespace App.Core
 			/// <summary>
 			/// Goes through the filled in IFD entries and converts them to metadata
 			/// </summary>
-			public ImGearMetadataTree ReadData(ByteStream stream)
+			public ImGearMetadataTree ReadData(EndianStream stream)
 			{
 				object mainData = null;
 				ImGearMetadataTree result = new ImGearMetadataTree(it, (int)it);
@@ -4594,7 +4595,7 @@ namespace App.Core
 			/// Reads the value(s) of the entry.
 			/// Values that reach past the end of the stream are read as far as possible.
 			/// </summary>
-			public object ReadEntryData(ByteStream stream, int index)
+			public object ReadEntryData(EndianStream stream, int index)
 			{
 				object result = null;
 				int tagSize;
@@ -4641,7 +4642,7 @@ namespace App.Core
 				return result;
 			}
 
-			public void ReadEXIF(ByteStream stream, uint ExifIFDOffset)
+			public void ReadEXIF(EndianStream stream, uint ExifIFDOffset)
 			{
 				int originalOffset = (int)stream.Position;
 				stream.Seek((long)ExifIFDOffset, IGSeekOrigin.BEGIN);
@@ -4732,7 +4733,7 @@ namespace App.Core
 			/// <returns>the size, 2 bytes aligned</returns>
 			public static int CalculateSize(ImGearMetadataTree metadata)
 			{
-				return WriteData(metadata, (ByteStream)null);
+				return WriteData(metadata, (EndianStream)null);
 			}
 
 			/// <summary>
@@ -4741,7 +4742,7 @@ namespace App.Core
 			/// <param name="metadata">The metadata to write</param>
 			/// <param name="stream">The stream to write to - if null, only the size is computed</param>
 			/// <returns>the size of the IFD including its data</returns>
-			public static int WriteData(ImGearMetadataTree metadata, ByteStream stream)
+			public static int WriteData(ImGearMetadataTree metadata, EndianStream stream)
 			{
 				return WriteData(metadata, stream, 0, 0);
 			}
@@ -4784,7 +4785,7 @@ namespace App.Core
 			/// <param name="TiffStartOffset">The start of the tiff in the file stream</param>
 			/// <param name="NextIFDOffset">The offset of the next IFD - 0 if unset</param>
 			/// <returns>the size</returns>
-			public static int WriteData(ImGearMetadataTree metadata, ByteStream stream, int TiffStartOffset, int NextIFDOffset)
+			public static int WriteData(ImGearMetadataTree metadata, EndianStream stream, int TiffStartOffset, int NextIFDOffset)
 			{
 				if (metadata == null)
 				{
@@ -4850,7 +4851,7 @@ namespace App.Core
 
 							if (stream != null)
 							{
-								stream.__nef2d127de37b942baad06145(directoryEntry.Tag);
+								stream.PageCollectionBase(directoryEntry.Tag);
 								stream.b(directoryEntry.Type);
 								stream.be(directoryEntry.Count);
 								stream.be(directoryEntry.Value);
@@ -4928,7 +4929,7 @@ namespace App.Core
 		/// <summary>
 		/// Options for TIFF images
 		/// </summary>
-		public partial class TiffOptions : global::c.__n5feceb66ffc86f38d952786c
+		public partial class TiffOptions : Codecs.FormatOptions
 		{
 			public TiffOptions()
 			{
@@ -4968,20 +4969,20 @@ namespace App.Core
 		/// <summary>
 		/// Writes uncompressed rows.
 		/// </summary>
-		public class UncompressedRowEncoder : global::c.bd
+		public class UncompressedRowEncoder : Codecs.RowEncoder
 		{
 			public UncompressedRowEncoder()
 			{
 			}
 
 			//Writes a row to a TIFF file
-			public override void EncodeAndWriteRow(ByteStream stream, byte[] buffer, int offset, int length)
+			public override void EncodeAndWriteRow(EndianStream stream, byte[] buffer, int offset, int length)
 			{
 				stream.Write(buffer, offset, length);
 			}
 
 			//Writes a row to a TIFF file
-			public override void EncodeAndWriteRow(ByteStream stream, short[] buffer, int offset, int length)
+			public override void EncodeAndWriteRow(EndianStream stream, short[] buffer, int offset, int length)
 			{
 				stream.b(buffer, offset, length);
 			}

@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.IO;
 
 using TiffCodecs;
@@ -52,7 +53,7 @@ namespace App.Core
 			_EOICode = _ClearCode + 1;
 		}
 
-		public byte[] Decode(ByteStream inStream, uint size)
+		public byte[] Decode(EndianStream inStream, uint size)
 		{
 			MemoryStream outStream = null;
 			MemoryStream codeStack = new MemoryStream();

@@ -3,7 +3,9 @@ using System;
 using ImageGear.Formats;
 using ImageGear.Core;
 
-using c;
+using Codecs;
+
+using App.Metadata;
 using TiffCodecs;
 using App.Core;
 
@@ -11,7 +13,7 @@ namespace App.Core
 {
 	// Summary:
 	//     Provides access to common methods for JPEG.
-	internal partial class JpegFormat2 : FormatHandlerBase
+	internal partial class JpegFormat2 : RasterFormatBase
 	{
 		#region Primary Methods
 		// Summary:
@@ -19,7 +21,7 @@ namespace App.Core
 		// 
 		// Returns:
 		//     The saving parameters.
-		public override ColorConvertInfo PrepareSavingParams(ImGearRasterPage page, __n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			// Copies each JPEG option into the save settings one field at a time; any option added
 			// to JpegOptions is ignored here unless it is copied too. WritePage repeats the same
@@ -54,7 +56,7 @@ namespace App.Core
 		#region Abstract Members Overrides
 		// Summary:
 		//     Creates an empty page described by the JPEG header.
-		public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			JpegFormat2.JpegHeaderData JPEGFormatHeader = (JpegFormat2.JpegHeaderData)formatHeader;
 			JpegFormat.y JpegHeader = JPEGFormatHeader.JPEGHeader;
@@ -284,7 +286,7 @@ namespace App.Core
 		// Parameters:
 		//   Stream:
 		//     Source stream.
-		public override bool CanBeDetected(ByteStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			// A JPEG stream starts with the SOI marker 0xFFD8. The bytes are read big-endian,
 			// after the byte order is set on the next line.
@@ -302,7 +304,7 @@ namespace App.Core
 
 		// Summary:
 		//     Decodes the header of the JPEG image.
-		public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ByteStream stream, int PageNum, bool ReadMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, FormatOptions frmtOptions)
 		{
 			JpegFormat2.JpegHeaderData result = new JpegFormat2.JpegHeaderData();
 			result.Read(stream, (JpegFormat2.JpegOptions)frmtOptions);
@@ -312,10 +314,10 @@ namespace App.Core
 		/// <summary>
 		/// Reads the header using default options instead of options supplied by the caller.
 		/// </summary>
-		public __n4e07408562bedb8b60ce05c1 DecodeHeaderFromStream(ByteStream stream, int pageNum)
+		public FormatInfoBase DecodeHeaderFromStream(EndianStream stream, int pageNum)
 		{
 			JpegHeaderData jpegFormatHeader = new JpegHeaderData();
-			__n5feceb66ffc86f38d952786c options = new JpegOptions();
+			FormatOptions options = new JpegOptions();
 			jpegFormatHeader.Read(stream, (JpegOptions)options);
 			return jpegFormatHeader;
 		}
@@ -325,14 +327,14 @@ namespace App.Core
 		// 
 		// Returns:
 		//     Page Count Of JPEG File, always 1.
-		public override int GetPageCount(ByteStream Stream, __n5feceb66ffc86f38d952786c FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, FormatOptions FrmtOptions)
 		{
 			return 1;
 		}
 
 		// Summary:
 		//     Writes an JPEG page.
-		public override void WritePage(ImGearRasterPage Page, ByteStream Stream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override void WritePage(ImGearRasterPage Page, EndianStream Stream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions)
 		{
 			JpegFormat2.JpegOptions jpegOptions = (JpegFormat2.JpegOptions)frmtOptions;
 			JpegFormat.aa PredictedOptions = new JpegFormat.aa();
@@ -351,7 +353,7 @@ namespace App.Core
 
 		// Summary:
 		//     Reads a JPEG page, with or without its pixels.
-		public override ImGearPage ReadPage(ByteStream igStream, int PageNum, IGFormatCommands Options, __n5feceb66ffc86f38d952786c FrmtOptions)
+		public override ImGearPage ReadPage(EndianStream igStream, int PageNum, IGFormatCommands Options, FormatOptions FrmtOptions)
 		{
 			ImGearRasterPage igPage;
 
@@ -360,7 +362,7 @@ namespace App.Core
 			if (((int)Options & 2) != 0)
 			{
 
-				__n4e07408562bedb8b60ce05c1 jpegFormatHeader;
+				FormatInfoBase jpegFormatHeader;
 				jpegFormatHeader = this.DecodeHeader(igStream, PageNum, false, FrmtOptions);
 				igPage = this.CreatePage(jpegFormatHeader);  
 				// The palette has to be set before AllocateImage so the buffer matches it.
@@ -378,7 +380,7 @@ namespace App.Core
 			}
 			else
 			{
-				__n4e07408562bedb8b60ce05c1 jpegFormatHeader;
+				FormatInfoBase jpegFormatHeader;
 				jpegFormatHeader = this.DecodeHeader(igStream, PageNum, true, FrmtOptions);
 				igPage = this.CreatePage(jpegFormatHeader);   
 			}
@@ -398,7 +400,7 @@ namespace App.Core
 		// 
 		//   UniHdr:
 		//     The JPEG header.
-		public override void DecodePixels(ImGearRasterPage page, ByteStream stream, __n4e07408562bedb8b60ce05c1 UniHdr)
+		public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase UniHdr)
 		{
 			JpegFormat2.JpegHeaderData JPEGFormatHeader = (JpegFormat2.JpegHeaderData)UniHdr;
 			DibBuffer igImage = (DibBuffer)page.DIB;
@@ -413,9 +415,9 @@ namespace App.Core
 		#region Format-specific Methods
 		// Summary:
 		//     Reads the header of the thumbnail stored in the EXIF or JFIF data.
-		public override DecoderBase2 DecodeThumbnailHeader(ByteStream stream, int pageNum, bool readMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override BasicFormatInfo DecodeThumbnailHeader(EndianStream stream, int pageNum, bool readMetaData, FormatOptions frmtOptions)
 		{
-			DecoderBase2 fmtInfo = null;
+			BasicFormatInfo fmtInfo = null;
 			JpegFormat2.JpegHeaderData jpegFormatHeader = new JpegHeaderData();
 			jpegFormatHeader.Read(stream, (JpegFormat2.JpegOptions)frmtOptions);
 
@@ -459,7 +461,7 @@ namespace App.Core
 		// Parameters:
 		//   UniHdr:
 		//     The thumbnail header returned by DecodeThumbnailHeader.
-		public override ImGearRasterPage CreateThumbnailPage(DecoderBase2 UniHdr)
+		public override ImGearRasterPage CreateThumbnailPage(BasicFormatInfo UniHdr)
 		{
 			if (UniHdr is ExifMetadataHandler.ThumbnailDecoder)
 				return ExifMetadataHandler.CreateThumbnail((ExifMetadataHandler.ThumbnailDecoder)UniHdr);
@@ -483,7 +485,7 @@ namespace App.Core
 		// 
 		//   UniHdr:
 		//     The thumbnail header returned by DecodeThumbnailHeader.
-		public override void DecodeThumbnailPixels(ImGearRasterPage page, ByteStream stream, DecoderBase2 UniHdr)
+		public override void DecodeThumbnailPixels(ImGearRasterPage page, EndianStream stream, BasicFormatInfo UniHdr)
 		{
 			if (UniHdr is ExifMetadataHandler.ThumbnailDecoder)
 			{
@@ -500,7 +502,7 @@ namespace App.Core
 		#region Nested Types
 		// Summary:
 		//     Represents common JPEG header.
-		public partial class JpegHeaderData : __n4e07408562bedb8b60ce05c1
+		public partial class JpegHeaderData : FormatInfoBase
 		{
 			// Summary:
 			//     Reads the JPEG header from the stream.
@@ -510,7 +512,7 @@ namespace App.Core
 			//     The stream to read the JPEG header from.
 			//   options:
 			//     The JPEG options.
-			public void Read(ByteStream stream, JpegFormat2.JpegOptions options)
+			public void Read(EndianStream stream, JpegFormat2.JpegOptions options)
 			{
 				// The start offset is recorded so that DecodePixels can seek back here later.
 				this.StartOffset = stream.Position;
@@ -534,7 +536,7 @@ namespace App.Core
 		#region Nested Types
 		// Summary:
 		//     Options for reading and writing JPEG images.
-		public partial class JpegOptions : __n5feceb66ffc86f38d952786c
+		public partial class JpegOptions : FormatOptions
 		{
 		}
 		#endregion // Nested Types
@@ -545,9 +547,9 @@ namespace App.Core
 {
 	// Summary:
 	//     Provides access to common methods for the clipboard container format.
-	internal partial class ContainerFormat : FormatHandlerBase
+	internal partial class ContainerFormat : RasterFormatBase
 	{
-		public override ColorConvertInfo PrepareSavingParams(ImGearRasterPage page, __n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			BmpFormat B = new BmpFormat();
 			BmpFormat.BmpFormatOptions NewOptions = new BmpFormat.BmpFormatOptions();
@@ -559,7 +561,7 @@ namespace App.Core
 			{
 				compression = (ImGearCompressions)1;
 			}
-			ColorConvertInfo FullParams = B.PrepareSavingParams(page, NewOptions, compression, saveOptions, allocateBuffers);
+			ConversionResult FullParams = B.PrepareSavingParams(page, NewOptions, compression, saveOptions, allocateBuffers);
 			return FullParams;
 		}
 
@@ -568,7 +570,7 @@ namespace App.Core
 			this.p();
 		}
 
-		public override __n5feceb66ffc86f38d952786c GetOptions()
+		public override FormatOptions GetOptions()
 		{
 			return null;
 		}
@@ -578,7 +580,7 @@ namespace App.Core
 		// 
 		// Returns:
 		//     Page Count Of the container file, always 1.
-		public override int GetPageCount(ByteStream Stream, __n5feceb66ffc86f38d952786c FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, FormatOptions FrmtOptions)
 		{
 			return 1;
 		}
@@ -622,7 +624,7 @@ namespace App.Core
 
 		// Summary:
 		//     Reads the container header and the header of the bitmap stored in it.
-		public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ByteStream igStream, int PageNum, bool ReadMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData, FormatOptions frmtOptions)
 		{
 			// The container header is always read from the start of the stream, whatever the
 			// current position.
@@ -693,7 +695,7 @@ namespace App.Core
 		// Parameters:
 		//   igStream:
 		//     Source stream.
-		public override bool CanBeDetected(ByteStream igStream)
+		public override bool CanBeDetected(EndianStream igStream)
 		{
 			// The signature 0xC350 is read little-endian, which is why the byte order is set
 			// before reading.
@@ -714,7 +716,7 @@ namespace App.Core
 
 		// Summary:
 		//     Decodes the bitmap pixels into the specified page.
-		public override void DecodePixels(ImGearRasterPage igPage, ByteStream igStream, __n4e07408562bedb8b60ce05c1 UniHdr)
+		public override void DecodePixels(ImGearRasterPage igPage, EndianStream igStream, FormatInfoBase UniHdr)
 		{
 			ContainerFormat.ContainerHeader formatHeader = (ContainerFormat.ContainerHeader)UniHdr;
 			formatHeader.kh.DecodePixels(igPage, igStream, formatHeader.ki);
@@ -722,7 +724,7 @@ namespace App.Core
 
 		// Summary:
 		//     The function CreatePage defines the new page.
-		public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			ContainerFormat.ContainerHeader header = (ContainerFormat.ContainerHeader)formatHeader;
 
@@ -738,7 +740,7 @@ namespace App.Core
 		#region Nested Types
 		// Summary:
 		//     Class representing the format header for the clipboard container.
-		private partial class ContainerHeader : __n4e07408562bedb8b60ce05c1
+		private partial class ContainerHeader : FormatInfoBase
 		{
 			// Summary:
 			//     Gets the compression of the stored bitmap.
@@ -762,11 +764,11 @@ namespace App.Core
 	{
 		// Summary:
 		//     Represents the common thumbnail header.
-		public partial class ThumbnailDecoder : DecoderBase2
+		public partial class ThumbnailDecoder : BasicFormatInfo
 		{
 			// Summary:
 			//     Reads the thumbnail header stored as TIFF data in the metadata.
-			public void Read(ByteStream stream, ImGearMetadataTree metadata, int ExifDataOffset)
+			public void Read(EndianStream stream, ImGearMetadataTree metadata, int ExifDataOffset)
 			{
 				new IGDetectData();
 				// Thumbnails stored in EXIF are TIFF data, so the TIFF filter (format 20) does the
@@ -775,10 +777,10 @@ namespace App.Core
 				this.a = tiffFilter.a(stream, metadata, ExifDataOffset);
 			}
 
-			public void Read(ByteStream stream)
+			public void Read(EndianStream stream)
 			{
 				TiffCodec tiffFilter = (TiffCodec)ImGearFileFormats.Filters.Get((ImGearFormats)20);
-				this.a = tiffFilter.a(stream, ((IOptionsProvider)tiffFilter).GetOptions(), new ImGearLoadOptions());
+				this.a = tiffFilter.a(stream, ((ImageFormatBase)tiffFilter).GetOptions(), new ImGearLoadOptions());
 			}
 
 			// Summary:
@@ -791,7 +793,7 @@ namespace App.Core
 
 			// Summary:
 			//     Decodes the thumbnail pixels into the specified page.
-			public void DecodeThumbnailPixels(ImGearRasterPage page, ByteStream stream)
+			public void DecodeThumbnailPixels(ImGearRasterPage page, EndianStream stream)
 			{
 				TiffCodec tiffFilter = (TiffCodec)ImGearFileFormats.Filters.Get((ImGearFormats)20);
 				tiffFilter.DecodePixels(page, stream, this.a);

@@ -1,3 +1,4 @@
+using App.Metadata;
 using ImageGear.Core;
 using App.Imaging;
 using BagOperations;
@@ -23,7 +24,7 @@ namespace ImageGear.Processing.ImageClean
 
 		/// <summary>
 		/// Shared test behind every CanApply method: the page must be non-null, raster, and carry a
-		/// DIB that is a BinaryBitmap. Each check is ordered so the next one never touches a null.
+		/// DIB that is a RunLengthDib. Each check is ordered so the next one never touches a null.
 		/// </summary>
 		private bool IsSupportedPage(ImGearPage page)
 		{
@@ -44,7 +45,7 @@ namespace ImageGear.Processing.ImageClean
 				return false;
 			}
 
-			if (!((page.DIB) is BinaryBitmap))
+			if (!((page.DIB) is RunLengthDib))
 			{
 				return false;
 			}
@@ -213,7 +214,7 @@ namespace ImageGear.Processing.ImageClean
 			ImGearRasterPage rasterPage = (ImGearRasterPage)page;
 			// Always true after the verifier check; if it were false, zero would be returned as
 			// the spot count.
-			if (rasterPage.DIB is BinaryBitmap)
+			if (rasterPage.DIB is RunLengthDib)
 			{
 				num = ImageCleaner.CountInkPixels(rasterPage, objectSize);
 			}
@@ -241,7 +242,7 @@ namespace ImageGear.Processing.ImageClean
 				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
-			if (imGearRasterPage.DIB is BinaryBitmap)
+			if (imGearRasterPage.DIB is RunLengthDib)
 			{
 				ImageCleaner.RemoveBorderLines(imGearRasterPage, cleanBorderOptions);
 			}
@@ -270,7 +271,7 @@ namespace ImageGear.Processing.ImageClean
 				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
-			if (imGearRasterPage.DIB is BinaryBitmap)
+			if (imGearRasterPage.DIB is RunLengthDib)
 			{
 				ImageCleaner.RemoveSpecks(imGearRasterPage, minWidth, minHeight, minThickness);
 			}
@@ -317,7 +318,7 @@ namespace ImageGear.Processing.ImageClean
 				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
 			}
 			ImGearRasterPage rasterPage = (ImGearRasterPage)page;
-			if (rasterPage.DIB is BinaryBitmap)
+			if (rasterPage.DIB is RunLengthDib)
 			{
 				ImageCleaner.RemoveNoiseBlobsInPage(rasterPage, minWidth, minHeight, minThickness, minLetterSize, maxLetterSize, maxBorderSize);
 			}
@@ -351,7 +352,7 @@ namespace ImageGear.Processing.ImageClean
 				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
-			if (imGearRasterPage.DIB is BinaryBitmap)
+			if (imGearRasterPage.DIB is RunLengthDib)
 			{
 				ImageCleaner.AlignDocument(imGearRasterPage, documentType);
 			}
@@ -379,7 +380,7 @@ namespace ImageGear.Processing.ImageClean
 				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
-			if (imGearRasterPage.DIB is BinaryBitmap)
+			if (imGearRasterPage.DIB is RunLengthDib)
 			{
 				ImageCleaner.ApplyContrastIfDark((ImGearPage)imGearRasterPage, percentOfBlack);
 			}
@@ -406,7 +407,7 @@ namespace ImageGear.Processing.ImageClean
 				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
-			if (imGearRasterPage.DIB is BinaryBitmap)
+			if (imGearRasterPage.DIB is RunLengthDib)
 			{
 				ImageCleaner.CropToContent(imGearRasterPage);
 			}
@@ -432,7 +433,7 @@ namespace ImageGear.Processing.ImageClean
 				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
-			if (imGearRasterPage.DIB is BinaryBitmap)
+			if (imGearRasterPage.DIB is RunLengthDib)
 			{
 				ImageCleaner.RemovePunchHoles(imGearRasterPage, options);
 			}
@@ -457,7 +458,7 @@ namespace ImageGear.Processing.ImageClean
 				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
-			if (imGearRasterPage.DIB is BinaryBitmap)
+			if (imGearRasterPage.DIB is RunLengthDib)
 			{
 				ImageCleaner.RemoveDottedLines(imGearRasterPage, options);
 			}
@@ -482,7 +483,7 @@ namespace ImageGear.Processing.ImageClean
 				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
-			if (imGearRasterPage.DIB is BinaryBitmap)
+			if (imGearRasterPage.DIB is RunLengthDib)
 			{
 				ImageCleaner.RemoveLines(imGearRasterPage, options);
 			}
