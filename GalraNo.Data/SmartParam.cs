@@ -7,7 +7,7 @@ namespace GalraNo.Data
     public class SmartParam
     {
         public SmartParam(string name, object value)
-            : this(name, value, null, ParameterDirection.Input)
+            : this(name, value, (DBCommand.DbDataTypes?)null, ParameterDirection.Input)
         {
         }
 
@@ -17,7 +17,7 @@ namespace GalraNo.Data
         }
 
         public SmartParam(string name, object value, ParameterDirection direction)
-            : this(name, value, null, direction)
+            : this(name, value, (DBCommand.DbDataTypes?)null, direction)
         {
         }
 
@@ -29,6 +29,27 @@ namespace GalraNo.Data
         public SmartParam(string name, object value, DBCommand.DbDataTypes type, ParameterDirection direction)
             : this(name, value, (DBCommand.DbDataTypes?)type, direction)
         {
+        }
+
+        /// <summary>A parameter typed by its .NET type (e.g. a null Guid), mapped to the nearest DbDataTypes.</summary>
+        public SmartParam(string name, object value, Type type, ParameterDirection direction)
+            : this(name, value, ToDbDataType(type), direction)
+        {
+        }
+
+        private static DBCommand.DbDataTypes? ToDbDataType(Type type)
+        {
+            if (type == null) return null;
+            if (type == typeof(Guid)) return DBCommand.DbDataTypes.Guid;
+            if (type == typeof(string)) return DBCommand.DbDataTypes.VarChar;
+            if (type == typeof(char)) return DBCommand.DbDataTypes.Char;
+            if (type == typeof(int) || type == typeof(long)) return DBCommand.DbDataTypes.Int;
+            if (type == typeof(short) || type == typeof(byte)) return DBCommand.DbDataTypes.SMALLINT;
+            if (type == typeof(decimal) || type == typeof(double) || type == typeof(float)) return DBCommand.DbDataTypes.Decimal;
+            if (type == typeof(DateTime)) return DBCommand.DbDataTypes.DateTime;
+            if (type == typeof(bool)) return DBCommand.DbDataTypes.BIT;
+            if (type == typeof(byte[])) return DBCommand.DbDataTypes.VarBinary;
+            throw new ArgumentException("No database type for " + type.FullName, "type");
         }
 
         private SmartParam(string name, object value, DBCommand.DbDataTypes? type, ParameterDirection direction)

@@ -258,24 +258,6 @@ Partial Public Class MITAREXListBox
 
     End Sub
 
-    Public ReadOnly Property List(ByVal iRow As Integer, ByVal iCol As Integer) As Object
-        Get
-            Dim oRet As Object = Nothing
-
-            ' An index outside 0 to ListCount - 1 returns Nothing instead of raising an error.
-            If iRow < 0 OrElse Me.ListCount <= iRow Then
-                Return Nothing
-            End If
-
-            Dim oRow As UltraGridRow = GetRowByKey(CStr(iRow))
-
-            If Not oRow Is Nothing Then
-                oRet = New TALBETRAListBoxCell(oRow.Cells(iCol))
-            End If
-
-            Return oRet
-        End Get
-    End Property
 
 #End Region    ' Methods
 

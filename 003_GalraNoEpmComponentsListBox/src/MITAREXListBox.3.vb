@@ -11,7 +11,16 @@ Partial Public Class MITAREXListBox
 	Implements IListBoxEvents
 
 
-	WriteOnly Property CellSelectBackColor(ByVal iRow As Integer, ByVal iCol As Integer) As Color Implements IListBoxEvents.CellSelectBackColor
+	Property CellSelectBackColor(ByVal iRow As Integer, ByVal iCol As Integer) As Color
+        Get
+            Dim oGridRow As Infragistics.Win.UltraWinGrid.UltraGridRow
+            oGridRow = GetRowByKey(iRow)
+            If oGridRow Is Nothing Then
+                Return AsGrid.DisplayLayout.Override.SelectedCellAppearance.BackColor
+            Else
+                Return oGridRow.Cells(iCol).SelectedAppearance.BackColor
+            End If
+        End Get
 		Set(ByVal Value As Color)
 			Dim clr As Color
 			Dim aRow As UltraGridRow
@@ -43,7 +52,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Property SelectForeColor() As Color Implements IListBoxEvents.SelectForeColor
+	Property SelectForeColor() As Color
 		Get
 			' The stored color wins once it has been set. Otherwise the grid's current selection
 			' color is read back.
@@ -59,7 +68,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Property SelectBackColor() As Color Implements IListBoxEvents.SelectBackColor
+	Property SelectBackColor() As Color
 		Get
 			If Not mclrSelectBack.IsEmpty Then
 				SelectBackColor = mclrSelectBack
@@ -75,7 +84,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Public Function EndEdit(ByVal bValidate As Boolean) As Boolean Implements IListBoxEvents.EndEdit
+	Public Function EndEdit(ByVal bValidate As Boolean) As Boolean
 		' True commits the cell being edited. False discards its pending change.
 		If bValidate Then
 			If AsGrid.ActiveCell IsNot Nothing Then
@@ -88,7 +97,7 @@ Partial Public Class MITAREXListBox
 		End If
 	End Function
 
-	Public Overloads Sub DeleteDependents(ByVal iRow As Integer) Implements IListBoxEvents.DeleteDependents
+	Public Overloads Sub DeleteDependents(ByVal iRow As Integer)
 		Dim aRow As UltraGridRow
 		Dim band As UltraGridChildBand
 		Dim aTemp As UltraGridRow
@@ -118,7 +127,7 @@ Partial Public Class MITAREXListBox
 
 	End Sub
 
-	Property CellBackColor(ByVal iRow As Integer, ByVal iCol As Integer) As Color Implements IListBoxEvents.CellBackColor
+	Property CellBackColor(ByVal iRow As Integer, ByVal iCol As Integer) As Color
 		Get
 			Dim aRow As UltraGridRow
 			aRow = GetRow(iRow, Nothing)
@@ -137,7 +146,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Property CellText(ByVal iRow As Integer, ByVal iCol As Integer) As String Implements IListBoxEvents.CellText
+	Property CellText(ByVal iRow As Integer, ByVal iCol As Integer) As String
 		Get
 			Dim aRow As UltraGridRow
 			aRow = GetRow(iRow, Nothing)
@@ -176,7 +185,7 @@ Partial Public Class MITAREXListBox
 
 	End Sub
 
-	Public Sub SetRowFontBold(ByVal iRow As Integer, ByVal bBold As Boolean) Implements IListBoxEvents.SetRowFontBold
+	Public Sub SetRowFontBold(ByVal iRow As Integer, ByVal bBold As Boolean)
 		Dim aRow As UltraGridRow
 		Dim c As Integer
 		Dim fData As FontData
@@ -195,14 +204,14 @@ Partial Public Class MITAREXListBox
 		End If
 	End Sub
 
-	ReadOnly Property SelCount() As Integer Implements IListBoxEvents.SelCount
+	ReadOnly Property SelCount() As Integer
 		Get
 			SelCount = AsGrid.Selected.Rows.Count
 
 		End Get
 	End Property
 
-	Public Sub SetRowFontStrikeThru(ByVal iRow As Integer, ByVal bFlag As Boolean) Implements IListBoxEvents.SetRowFontStrikeThru
+	Public Sub SetRowFontStrikeThru(ByVal iRow As Integer, ByVal bFlag As Boolean)
 		Dim aRow As UltraGridRow
 		Dim c As Integer
 		Dim fData As FontData
@@ -222,7 +231,7 @@ Partial Public Class MITAREXListBox
 
 	End Sub
 
-	Public Sub SetRowForeColor(ByVal iRow As Integer, ByVal clr As Color) Implements IListBoxEvents.SetRowForeColor
+	Public Sub SetRowForeColor(ByVal iRow As Integer, ByVal clr As Color)
 		Dim aRow As UltraGridRow
 		aRow = GetRow(iRow, Nothing)
 		If Not aRow Is Nothing Then
@@ -230,11 +239,11 @@ Partial Public Class MITAREXListBox
 		End If
 	End Sub
 
-	Public Sub SetRowSelectForeColor(ByVal iRow As Integer, ByVal clr As Color) Implements IListBoxEvents.SetRowSelectForeColor
+	Public Sub SetRowSelectForeColor(ByVal iRow As Integer, ByVal clr As Color)
 		AsGrid.DisplayLayout.Override.SelectedRowAppearance.ForeColor = clr
 	End Sub
 
-	Public Sub SetRowBackColor(ByVal iRow As Integer, ByVal clr As Color) Implements IListBoxEvents.SetRowBackColor
+	Public Sub SetRowBackColor(ByVal iRow As Integer, ByVal clr As Color)
 		Dim aRow As UltraGridRow
 		aRow = GetRow(iRow, Nothing)
 		If Not aRow Is Nothing Then
@@ -243,14 +252,14 @@ Partial Public Class MITAREXListBox
 		End If
 	End Sub
 
-	Public Sub Drag(ByVal iAction As Integer) Implements IListBoxEvents.Drag
+	Public Sub Drag(ByVal iAction As Integer)
 		' Only action 1 starts a drag, and the whole control is the drag data.
 		If iAction = 1 Then
 			Me.grd.DoDragDrop(Me, DragDropEffects.Copy Or DragDropEffects.Move Or DragDropEffects.Link Or DragDropEffects.Scroll)
 		End If
 	End Sub
 
-	Property DragIcon() As Image Implements IListBoxEvents.DragIcon
+	Property DragIcon() As Image
 		Get
 
 			DragIcon = miDragIcon
@@ -260,7 +269,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Property CharSearchColumn() As Integer Implements IListBoxEvents.CharSearchColumn
+	Property CharSearchColumn() As Integer
 		Get
 			CharSearchColumn = miColSearchColumn
 		End Get
@@ -269,7 +278,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Property TopIndex() As Integer Implements IListBoxEvents.TopIndex
+	Property TopIndex() As Integer
 		Get
 			Dim lTop As Integer = -1
 			Dim aRow As UltraGridRow
@@ -300,7 +309,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Property ItemLines() As Integer Implements IListBoxEvents.ItemLines
+	Property ItemLines() As Integer
 		Get
 			ItemLines = AsGrid.DisplayLayout.Override.RowSizingAutoMaxLines
 		End Get
@@ -311,7 +320,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Property ItemStyle() As ListBoxItemStyles Implements IListBoxEvents.ItemStyle
+	Property ItemStyle() As ListBoxItemStyles
 		Get
 			ItemStyle = m_itemStyle
 		End Get
@@ -323,7 +332,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Property CellForeColor(ByVal iRow As Integer, ByVal iCol As Integer) As Color Implements IListBoxEvents.CellForeColor
+	Property CellForeColor(ByVal iRow As Integer, ByVal iCol As Integer) As Color
 		Get
 			Dim defaultForeColor As Color = AsGrid.DisplayLayout.Appearance.ForeColor
 			Dim aRow As UltraGridRow = GetRow(iRow, Nothing)
@@ -341,7 +350,7 @@ Partial Public Class MITAREXListBox
 		End Set
 	End Property
 
-	Property CellFont(ByVal iRow As Integer, ByVal iCol As Integer) As Font Implements IListBoxEvents.CellFont
+	Property CellFont(ByVal iRow As Integer, ByVal iCol As Integer) As Font
 		Get
 			Dim defaultFont As Font = AsGrid.Font
 			Dim aRow As UltraGridRow = GetRow(iRow, Nothing)
@@ -385,7 +394,7 @@ Partial Public Class MITAREXListBox
 		End With
 	End Function
 
-	Public Function InsertItem(ByVal lIndex As Integer, ByVal sValue As String, Optional ByVal iItemLevel As Integer = 0, Optional ByVal iParent As Integer = 0) As Integer Implements IListBoxEvents.InsertItem
+	Public Function InsertItem(ByVal lIndex As Integer, ByVal sValue As String, Optional ByVal iItemLevel As Integer = 0, Optional ByVal iParent As Integer = 0) As Integer
 		Dim iNewIndex As Integer = 0
 		If MultiBand Then
 			iNewIndex = AddTreeItem(sValue, iParent, iItemLevel)
@@ -403,7 +412,7 @@ Partial Public Class MITAREXListBox
 	''' inserts at that position. The active row is put back at the end, and mbLoading stays True
 	''' for the whole add.
 	''' </summary>
-	Public Sub AddItem(ByVal sValue As String, Optional ByVal lPos As Integer = -333) Implements IListBoxEvents.AddItem
+	Public Sub AddItem(ByVal sValue As String, Optional ByVal lPos As Integer = -333)
 		Dim aRow As UltraGridRow
 		Dim aData As System.Data.DataRow
 		Dim aKeys() As String = Nothing
@@ -544,7 +553,7 @@ SkipExtended:
 		mbLoading = False
 	End Sub
 
-	ReadOnly Property RealColumn(ByVal iCol As Integer) As Integer Implements IListBoxEvents.RealColumn
+	ReadOnly Property RealColumn(ByVal iCol As Integer) As Integer
 		Get
 			Dim x As UltraGridColumn
 			RealColumn = 0
@@ -560,13 +569,13 @@ SkipExtended:
 		End Get
 	End Property
 
-	ReadOnly Property OverheadWidth() As Integer Implements IListBoxEvents.OverheadWidth
+	ReadOnly Property OverheadWidth() As Integer
 		Get
 			OverheadWidth = 2
 		End Get
 	End Property
 
-	Property MultiBand() As Boolean Implements IListBoxEvents.MultiBand
+	Property MultiBand() As Boolean
 		Get
 			MultiBand = AsGrid.DisplayLayout.ViewStyle = ViewStyle.MultiBand
 		End Get

@@ -622,11 +622,6 @@ Partial Public Class MITAREXListBox
         End Set
     End Property
 
-    Public ReadOnly Property ScrollTips() As Boolean
-        Get
-            Return False
-        End Get
-    End Property
 
 
 #End Region

@@ -17,13 +17,16 @@ Partial Public Class MITAREXListBox
 	
 	
     'not selectable control property
-    Public WriteOnly Property ScrollTips() As Boolean
+    Public Property ScrollTips() As Boolean
+        Get
+            Return False
+        End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
 
     'not selectable control property
-    Public Property Appearance() As Integer Implements GalraNo.Epm.Components.UI.IListBoxEvents.Appearance
+    Public Property Appearance() As Integer
         Get
             Return System.Math.Abs(CInt(IIf(AsGrid.UseFlatMode = 0, 0, 1)))
         End Get
@@ -68,7 +71,7 @@ Partial Public Class MITAREXListBox
     End Function
 
     'enabled/disabled
-    Public Property Disabled() As Boolean Implements GalraNo.Epm.Components.UI.IListBoxEvents.Disabled
+    Public Property Disabled() As Boolean
         Get
             If Enabled = False Then
                 Disabled = True
@@ -81,7 +84,7 @@ Partial Public Class MITAREXListBox
             AsGrid.Enabled = IIf(Value = True, False, True)
         End Set
     End Property
-    Public Property Enabled() As Boolean Implements GalraNo.Epm.Components.UI.IListBoxEvents.Enabled
+    Public Property Enabled() As Boolean
         Get
             Enabled = mbEnabled
         End Get
@@ -109,7 +112,7 @@ Partial Public Class MITAREXListBox
         End Set
     End Property
 
-    Public Sub MakeColumnOptimal(ByVal iCol As Integer) Implements GalraNo.Epm.Components.UI.IListBoxEvents.MakeColumnOptimal
+    Public Sub MakeColumnOptimal(ByVal iCol As Integer)
         ' A negative index resizes every column in band 0.
         If iCol >= 0 Then
             AsGrid.DisplayLayout.Bands(0).Columns(iCol).PerformAutoResize()
@@ -132,7 +135,7 @@ Partial Public Class MITAREXListBox
         Next row
     End Sub
 
-	Public Property ColumnPicture(ByVal iCol As Integer) As Object Implements GalraNo.Epm.Components.UI.IListBoxEvents.ColumnPicture
+	Public Property ColumnPicture(ByVal iCol As Integer) As Object
 		Get
 			'If no image was assigned return a null image object
 			'	so you don't get error 345: coercion to object
@@ -212,11 +215,11 @@ Partial Public Class MITAREXListBox
     End Property
 
     'integral height
-    Public Sub IntegralHeight(ByVal iHeight As Integer) Implements GalraNo.Epm.Components.UI.IListBoxEvents.IntegralHeight
+    Public Sub IntegralHeight(ByVal iHeight As Integer)
 
     End Sub
 
-    Public Function ItemHeight(ByVal iItem As Integer) As Integer Implements GalraNo.Epm.Components.UI.IListBoxEvents.ItemHeight
+    Public Function ItemHeight(ByVal iItem As Integer) As Integer
         Dim iHeight As Integer
         iHeight = 0
         ' An index at or beyond the row count gives a height of 0.
@@ -246,11 +249,11 @@ Partial Public Class MITAREXListBox
         End Set
     End Property
     'returns number of items can be shown
-    Public Function ItemsShownComplete() As Integer Implements GalraNo.Epm.Components.UI.IListBoxEvents.ItemsShownComplete
+    Public Function ItemsShownComplete() As Integer
         ItemsShownComplete = AsGrid.DisplayLayout.Rows.VisibleRowCount
     End Function
 
-	Public Property MultiSelect() As Boolean Implements GalraNo.Epm.Components.UI.IListBoxEvents.MultiSelect
+	Public Property MultiSelect() As Boolean
 		Get
 			MultiSelect = mbMultiSelect
 		End Get
@@ -409,7 +412,7 @@ Partial Public Class MITAREXListBox
 
     End Sub
 
-    Public Sub StartEdit(ByVal irow As Integer, ByVal col As Integer) Implements GalraNo.Epm.Components.UI.IListBoxEvents.StartEdit
+    Public Sub StartEdit(ByVal irow As Integer, ByVal col As Integer)
 
         Dim oRow As Infragistics.Win.UltraWinGrid.UltraGridRow
 

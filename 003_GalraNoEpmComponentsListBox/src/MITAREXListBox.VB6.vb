@@ -95,7 +95,7 @@ GridMouseDownExit:
     '**********************************************************
     '* grid pixmaps
     '**********************************************************
-    Public Property ButtonPicture As Image Implements IListBoxEvents.ButtonPicture
+    Public Property ButtonPicture As Image
         Get
             Return Nothing
         End Get
@@ -103,14 +103,14 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property CalcVisibleOnly As Boolean Implements IListBoxEvents.CalcVisibleOnly
+    Public Property CalcVisibleOnly As Boolean
         '7/15/09
         Get
         End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
-    Public Property Cell3D As Boolean Implements IListBoxEvents.Cell3D
+    Public Property Cell3D As Boolean
         '7/15/09
         Get
         End Get
@@ -118,7 +118,7 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property CellEditStyle As CellEditStyles Implements IListBoxEvents.CellEditStyle
+    Public Property CellEditStyle As CellEditStyles
         '7/15/09
         Get
         End Get
@@ -126,21 +126,21 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property CopyItemDataString As Boolean Implements IListBoxEvents.CopyItemDataString
+    Public Property CopyItemDataString As Boolean
         '7/15/09
         Get
         End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
-    Public Property DropHighlightStyle As DropHighlightStyles Implements IListBoxEvents.DropHighlightStyle
+    Public Property DropHighlightStyle As DropHighlightStyles
         '7/15/09
         Get
         End Get
         Set(ByVal Value As DropHighlightStyles)
         End Set
     End Property
-    Public Property InheritBgColor As Boolean Implements IListBoxEvents.InheritBgColor
+    Public Property InheritBgColor As Boolean
         '7/15/09
         Get
         End Get
@@ -148,21 +148,21 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property LeftButtonOnly As Boolean Implements IListBoxEvents.LeftButtonOnly
+    Public Property LeftButtonOnly As Boolean
         '7/15/09
         Get
         End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
-    Public Property LeftItemClickOnly As Boolean Implements IListBoxEvents.LeftItemClickOnly
+    Public Property LeftItemClickOnly As Boolean
         '7/15/09
         Get
         End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
-    Public Property MouseIcon As Icon Implements IListBoxEvents.MouseIcon
+    Public Property MouseIcon As Icon
         '8/9/13
         Get
             Return Nothing
@@ -171,21 +171,21 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property MultilineHeader As Boolean Implements IListBoxEvents.MultilineHeader
+    Public Property MultilineHeader As Boolean
         '7/15/09
         Get
         End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
-    Public Property NoSelection As Boolean Implements IListBoxEvents.NoSelection
+    Public Property NoSelection As Boolean
         '7/15/09
         Get
         End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
-    Public Property PlusMinusPictureExpandable() As Boolean Implements IListBoxEvents.PlusMinusPictureExpandable
+    Public Property PlusMinusPictureExpandable() As Boolean
         'Put in code that allows the expansion symbols to be determined
         'by the user in the expandimage property.
         Get
@@ -211,7 +211,7 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property PlusMinusPictureExpanded() As Image Implements IListBoxEvents.PlusMinusPictureExpanded
+    Public Property PlusMinusPictureExpanded() As Image
         Get
             Return mimgExandImageExpanded
         End Get
@@ -230,7 +230,7 @@ GridMouseDownExit:
             'when we want to use the plusminus functionality
         End Set
     End Property
-    Public Property PlusMinusPictureLeaf() As Image Implements IListBoxEvents.PlusMinusPictureLeaf
+    Public Property PlusMinusPictureLeaf() As Image
         Get
             Return mimgExpandImageLeaf
         End Get
@@ -279,7 +279,7 @@ GridMouseDownExit:
         End Try
     End Sub
 
-    Public Property ReorderColumns() As Boolean Implements IListBoxEvents.ReorderColumns
+    Public Property ReorderColumns() As Boolean
         Get
             Return mbReorderColumns
         End Get
@@ -298,7 +298,7 @@ GridMouseDownExit:
     '**********************************************************
     '* Grid Properties
     '**********************************************************
-    Public Property RowColButtonDown As Image Implements IListBoxEvents.RowColButtonDown
+    Public Property RowColButtonDown As Image
         '7/15/09
         Get
             Return Nothing
@@ -307,7 +307,7 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property RowColButtonRemainUp As Boolean Implements IListBoxEvents.RowColButtonRemainUp
+    Public Property RowColButtonRemainUp As Boolean
         '7/15/09
         Get
         End Get
@@ -315,14 +315,14 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property RowColHeaderAppearance As ListBoxHeaderAppearance Implements IListBoxEvents.RowColHeaderAppearance
+    Public Property RowColHeaderAppearance As ListBoxHeaderAppearance
         '7/15/09
         Get
         End Get
         Set(ByVal Value As ListBoxHeaderAppearance)
         End Set
     End Property
-    Public Property RowColText As String Implements IListBoxEvents.RowColText
+    Public Property RowColText As String
         '7/15/09
         Get
             Return String.Empty
@@ -330,7 +330,7 @@ GridMouseDownExit:
         Set(ByVal Value As String)
         End Set
     End Property
-    Public Property RowColTextStyle As AlignConstants Implements IListBoxEvents.RowColTextStyle
+    Public Property RowColTextStyle As AlignConstants
         '7/15/09
         Get
         End Get
@@ -338,28 +338,28 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property RowHeaderAppearance As ListBoxHeaderAppearance Implements IListBoxEvents.RowHeaderAppearance
+    Public Property RowHeaderAppearance As ListBoxHeaderAppearance
         '7/15/09
         Get
         End Get
         Set(ByVal Value As ListBoxHeaderAppearance)
         End Set
     End Property
-    Public Property ShowTruncated As Boolean Implements IListBoxEvents.ShowTruncated
+    Public Property ShowTruncated As Boolean
         '7/15/09
         Get
         End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
-    Public Property ToolTipAlways As Boolean Implements IListBoxEvents.ToolTipAlways
+    Public Property ToolTipAlways As Boolean
         '7/15/09
         Get
         End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
-    Public Property WhatsThisHelpID As Integer Implements IListBoxEvents.WhatsThisHelpID
+    Public Property WhatsThisHelpID As Integer
         '7/15/09
         Get
         End Get
@@ -367,7 +367,7 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Overloads Property NoRowBorders() As Boolean Implements IListBoxEvents.NoRowBorders
+    Public Overloads Property NoRowBorders() As Boolean
         Get
             Return mbNoRowBorders
         End Get
@@ -376,7 +376,7 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property ChgEntryMode() As Boolean Implements IListBoxEvents.ChgEntryMode
+    Public Property ChgEntryMode() As Boolean
         Get
             Return mbChgEntryMode
         End Get
@@ -404,7 +404,7 @@ GridMouseDownExit:
     '5/26/05 Set value of background colors for cell editing
     ' So, at this point we are setting style back to grid both for
     ' vb style grid.
-    Public Property GridStyle() As ListBoxGridStyleConstants Implements IListBoxEvents.GridStyle
+    Public Property GridStyle() As ListBoxGridStyleConstants
         Get
             Return mGridStyle
         End Get
@@ -434,14 +434,14 @@ GridMouseDownExit:
     End Property
 
     '7/31/02
-    Public Shadows Property OpenEnded As Boolean Implements IListBoxEvents.OpenEnded
+    Public Shadows Property OpenEnded As Boolean
         Get
         End Get
         Set(ByVal Value As Boolean)
         End Set
     End Property
     '7/26/02
-    Public Shadows Property TabKeyNavigation() As TabKeyNavigationMode Implements IListBoxEvents.TabKeyNavigation
+    Public Shadows Property TabKeyNavigation() As TabKeyNavigationMode
         Get
             Return AsGrid.DisplayLayout.TabNavigation
         End Get
@@ -449,8 +449,8 @@ GridMouseDownExit:
             AsGrid.DisplayLayout.TabNavigation = Value
         End Set
     End Property
-    <SRDescription("CellEventHandling determines how to decide item  movement"), SRCategory("Behavior")>
-    Public Property CellEventHandling() As Boolean Implements IListBoxEvents.CellEventHandling
+    <Description("CellEventHandling determines how to decide item  movement"), Category("Behavior")>
+    Public Property CellEventHandling() As Boolean
         '7/11/06 rewritten in detail below based upon example from A/R
         Get
             Return mbCellEventHandling
@@ -481,7 +481,7 @@ GridMouseDownExit:
             End If
         End Set
     End Property
-    Public Property ItemPictureExpandable() As Image Implements IListBoxEvents.ItemPictureExpandable
+    Public Property ItemPictureExpandable() As Image
         Get
             Return mimgExandImageCollapsed
         End Get
@@ -499,7 +499,7 @@ GridMouseDownExit:
             End If
         End Set
     End Property
-    Public Property ItemPictureExpanded() As Image Implements IListBoxEvents.ItemPictureExpanded
+    Public Property ItemPictureExpanded() As Image
         Get
             Return PlusMinusPictureExpanded
         End Get
@@ -514,7 +514,7 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property ItemPictureLeaf() As Image Implements IListBoxEvents.ItemPictureLeaf
+    Public Property ItemPictureLeaf() As Image
         Get
             Return PlusMinusPictureLeaf
         End Get
@@ -551,7 +551,7 @@ GridMouseDownExit:
     '* Returns:
     '*    Nothing
     '****************************************************************
-    Public Sub MakeColumnVisible(ByVal iCol As Integer) Implements IListBoxEvents.MakeColumnVisible
+    Public Sub MakeColumnVisible(ByVal iCol As Integer)
         Dim nWidth As Integer
         ' mbLoading is held True while the width changes, so code that checks it can tell this
         ' change is not a user resize.
@@ -631,7 +631,7 @@ GridMouseDownExit:
     '*
     '* Returns: Boolean
     '****************************************************************
-    Public Property ItemExpandAll(ByVal iRow As Integer) As Boolean Implements IListBoxEvents.ItemExpandAll
+    Public Property ItemExpandAll(ByVal iRow As Integer) As Boolean
         Get
         End Get
         Set(value As Boolean)
@@ -681,7 +681,7 @@ GridMouseDownExit:
         Next
     End Function
 
-    Public ReadOnly Property FirstDependent(ByVal iRow As Integer) As Integer Implements IListBoxEvents.FirstDependent
+    Public ReadOnly Property FirstDependent(ByVal iRow As Integer) As Integer
         Get
             ' The result is the __key value of the first row in the first child band, not a row
             ' position. It is -1 when the row is missing or has no child rows.
@@ -694,13 +694,13 @@ GridMouseDownExit:
         End Get
     End Property
 
-    Public ReadOnly Property NextSibling(ByVal iRow As Integer) As Integer Implements IListBoxEvents.NextSibling
+    Public ReadOnly Property NextSibling(ByVal iRow As Integer) As Integer
         Get
             Return Nothing
         End Get
     End Property
 
-    Public Overloads Function FindString(ByVal Index As Integer, ByVal ColNum As Integer, ByVal SearchString As String) As Integer Implements IListBoxEvents.FindString
+    Public Overloads Function FindString(ByVal Index As Integer, ByVal ColNum As Integer, ByVal SearchString As String) As Integer
         ' Resume Next means a ColNum that does not exist on a row is skipped over rather than
         ' ending the search.
         On Error Resume Next
@@ -744,7 +744,7 @@ GridMouseDownExit:
         FindString = iRow
     End Function
 
-    Public Property SavedSortColumn As Integer Implements IListBoxEvents.SavedSortColumn
+    Public Property SavedSortColumn As Integer
         Get
             Return miSavedSortColumn
         End Get
@@ -753,7 +753,7 @@ GridMouseDownExit:
         End Set
     End Property
 
-    Public Property SavedSortOrder As Integer Implements IListBoxEvents.SavedSortOrder
+    Public Property SavedSortOrder As Integer
         Get
             Return miSavedSortOrder
         End Get

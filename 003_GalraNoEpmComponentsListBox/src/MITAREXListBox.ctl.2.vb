@@ -373,7 +373,6 @@ Partial Public Class MITAREXListBox
     End Sub
 
     Public Sub SendCheckAllClick() _
-     Implements IListBoxEvents.SendCheckAllClick
         ' The check-all box is reported like a header click on the checkbox column: row -1, area
         ' 6, left button.
         RaiseEvent ItemClick(-1, Me.miCheckBoxColumn, 6, 1, Nothing)

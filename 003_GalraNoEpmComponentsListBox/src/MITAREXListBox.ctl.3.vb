@@ -11,7 +11,6 @@ Partial Public Class MITAREXListBox
     '
     Public Event LBKeyDownEvent As UI.IListBoxEvents.LBKeyDownEventEventHandler Implements UI.IListBoxEvents.LBKeyDownEvent
     Public Event LBKeyUpEvent As UI.IListBoxEvents.LBKeyUpEventEventHandler Implements UI.IListBoxEvents.LBKeyUpEvent
-    Public Event LBClick As UI.IListBoxEvents.LBClickEventHandler Implements UI.IListBoxEvents.LBClick
 
     Public Shadows Event KeyUpEvent As KeyUpEventEventHandler
     Public Shadows Event Click As ClickEventHandler

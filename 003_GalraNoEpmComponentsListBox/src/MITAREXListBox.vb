@@ -44,112 +44,44 @@ Public Partial Class MITAREXListBox
 	#Region " Implemented Control Event Declaration "
 
 	''' <summary>
-	''' Each event in this region must keep exactly the signature declared in IListBoxEvents, or
-	''' its Implements clause no longer compiles.
+	''' These take the handler types of IListBoxEvents, which pass the list box as sender. LBItemClick,
+	''' LBItemDblClick, LBClick, LBKeyDownEvent, LBKeyUpEvent and LBMouseUp are declared beside the code
+	''' that raises them.
 	''' </summary>
-	Public Event LBMouseMove(ByVal x As Integer,
-							  ByVal y As Integer) Implements IListBoxEvents.LBMouseMove
-
-	Public Event LBItemDblClick() Implements IListBoxEvents.LBItemDblClick
-
-	Public Event LBKeyDownEvent(ByVal keyCode As Integer,
-								 ByVal Shift As Integer) Implements IListBoxEvents.LBKeyDownEvent
-
-	Public Event LBKeyUpEvent(ByVal keyCode As Integer,
-							   ByVal Shift As Integer) Implements IListBoxEvents.LBKeyUpEvent
-
-	Public Event LBDragDrop(ByVal Source As Object,
-							 ByVal x As Single,
-							 ByVal y As Single) Implements IListBoxEvents.LBDragDrop
-
-	Public Event LBMouseDown(ByVal Button As System.Int16,
-							  ByVal Shift As Integer,
-							  ByVal x As Single,
-							  ByVal y As Single) Implements IListBoxEvents.LBMouseDown
-
-	Public Event LBItemClick(ByVal r As UltraGridRow) Implements IListBoxEvents.LBItemClick
-
-	Public Event LBClick() Implements IListBoxEvents.LBClick
-
-	Public Event LBMouseUp(ByVal Button As System.Int16,
-							ByVal Shift As Integer,
-							ByVal x As Single,
-							ByVal y As Single) Implements IListBoxEvents.LBMouseUp
-
-	''' <summary>
-	''' cancel is ByRef so a handler can set it, and the raiser reads the handler's value after
-	''' RaiseEvent returns.
-	''' </summary>
-	Public Event LBDragStarting(ByVal RowIndex As Integer,
-								 ByVal ColIndex As Integer,
-								 ByRef cancel As Boolean) Implements IListBoxEvents.LBDragStarting
-
-	Public Event LBColumnsReordered() Implements IListBoxEvents.LBColumnsReordered
-
-	Public Event LBColumnSize(ByVal ColIndex As Integer,
-							   ByVal Width As Integer) Implements IListBoxEvents.LBColumnSize
-
-	Public Event LBCaretChange() Implements IListBoxEvents.LBCaretChange
+	Public Event LBMouseMove As IListBoxEvents.LBMouseMoveEventHandler Implements IListBoxEvents.LBMouseMove
+	Public Event LBDragDrop As IListBoxEvents.LBDragDropEventHandler Implements IListBoxEvents.LBDragDrop
+	Public Event LBMouseDown As IListBoxEvents.LBMouseDownEventHandler Implements IListBoxEvents.LBMouseDown
+	Public Event LBDragStarting As IListBoxEvents.LBDragStartingEventHandler Implements IListBoxEvents.LBDragStarting
+	Public Event LBColumnsReordered As IListBoxEvents.LBColumnsReorderedEventHandler Implements IListBoxEvents.LBColumnsReordered
+	Public Event LBColumnSize As IListBoxEvents.LBColumnSizeEventHandler Implements IListBoxEvents.LBColumnSize
+	Public Event LBCaretChange As IListBoxEvents.LBCaretChangeEventHandler Implements IListBoxEvents.LBCaretChange
 
 	#End Region
 
 	#Region " ActiveX Control Event Declaration "
-	' Same events as above, except exposed as ActiveX events
+	' Same events as above, except exposed as ActiveX events, with the signatures of the event delegates
 
-	Public Event CaretChange()
-
-	Public Event ColumnSize(ColIndex As Int32, width As Int32)
-
-	Public Event ColumnsReordered()
-
-	''' <summary>
-	''' As with LBDragStarting, cancel is ByRef so the handler's value reaches the raiser.
-	''' </summary>
-	Public Event DragStarting(RowIndex As Int32, ColIndex As Int32, ByRef cancel As Boolean)
-
-	Public Event ToolTipCell(ByVal RowIndex As Int32, ColIndex As Int32)
-
-	Public Event ItemClick(r As UltraGridRow)
-
-	Public Event MouseDown(Button As System.Int16, Shift As Int32, x As Single, y As Single)
-
-	Public Event MouseMove(x As Int32, y As Int32)
-
-	Public Event KeyPress(KeyAscii As Integer)
-
-	Public Event KeyDownEvent(keyCode As Int32, Shift As Int32)
-
-	Public Event DragDropEvent(Source As System.Object, x As Single, y As Single)
-
-	Public Event DragOverEvent(Source As System.Object, x As Single, y As Single, State As System.Int16)
-
-	''' <summary>
-	''' A handler reports the comparison result through Retval. It is ByRef so the value set in
-	''' the handler reaches the raiser.
-	''' </summary>
-	Public Event SortCompare(Row1 As UltraGridRow, Row2 As UltraGridRow, ByRef Retval As Integer)
-
-	Public Event AfterEdit(ColIndex As Int32)
-
-	Public Event CEChange(ColIndex As Int32, Text As System.String)
-
-	''' <summary>
-	''' cancel is ByRef, so a value set in a handler is visible to the raiser.
-	''' </summary>
-	Public Event CEKeyPress(ColIndex As Int32, KeyCode As Int32, Shift As Int32, ByRef cancel As Boolean)
-
-	Public Event CEKeyDown(ColIndex As Int32, KeyCode As Int32, Shift As Int32)
-
-	Public Event PostEdit()
-
-	Public Event ToolTipColumn(ColIndex As Int32)
-
-	''' <summary>
-	''' cancel is ByRef, so a value set in a handler is visible to the raiser.
-	''' </summary>
-	Public Event BeforeCellActivate(ColIndex As Int32, ByRef cancel As Boolean)
-
-	Public Event MouseEnter(Control As System.Object)
+	Public Event CaretChange As CaretChangeEventHandler
+	Public Event ColumnSize As ColumnSizeEventHandler
+	Public Event ColumnsReordered As ColumnsReorderedEventHandler
+	Public Event DragStarting As DragStartingEventHandler
+	Public Event ToolTipCell As ToolTipCellEventHandler
+	Public Event ItemClick As ItemClickEventHandler
+	Public Shadows Event MouseDown As MouseDownEventHandler
+	Public Shadows Event MouseMove As MouseMoveEventHandler
+	Public Shadows Event KeyPress As KeyPressEventHandler
+	Public Event KeyDownEvent As KeyDownEventEventHandler
+	Public Event DragDropEvent As DragDropEventEventHandler
+	Public Event DragOverEvent As DragOverEventEventHandler
+	Public Event SortCompare As SortCompareEventHandler
+	Public Event AfterEdit As AfterEditEventHandler
+	Public Event CEChange As CEChangeEventHandler
+	Public Event CEKeyPress As CEKeyPressEventHandler
+	Public Event CEKeyDown As CEKeyDownEventHandler
+	Public Event PostEdit As PostEditEventHandler
+	Public Event ToolTipColumn As ToolTipColumnEventHandler
+	Public Event BeforeCellActivate As BeforeCellActivateEventHandler
+	Public Shadows Event MouseEnter As MouseEnterEventHandler
 
 	#End Region
 
@@ -321,7 +253,7 @@ Public Partial Class MITAREXListBox
 	Private LEDGER_DESC_COL As String
 	Private LEDGER_ASC_COL As String
 
-	Private m_oListItems As TALBETRAListItems
+	Private m_oListItems As NGEPMListItems
 
 	Private miListIndexReset As Integer
 	Private malReIndex As ArrayList

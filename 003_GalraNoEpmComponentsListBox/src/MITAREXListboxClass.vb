@@ -23,7 +23,23 @@ Partial Public Class MITAREXListBox
 
 #Region "Parent's small property implementations.  They are all private and defined to simulate the parent's features"
 
-    WriteOnly Property List(ByVal iRow As Integer, ByVal iCol As Integer) As Object
+    Property List(ByVal iRow As Integer, ByVal iCol As Integer) As Object
+        Get
+            Dim oRet As Object = Nothing
+
+            ' An index outside 0 to ListCount - 1 returns Nothing instead of raising an error.
+            If iRow < 0 OrElse Me.ListCount <= iRow Then
+                Return Nothing
+            End If
+
+            Dim oRow As UltraGridRow = GetRowByKey(CStr(iRow))
+
+            If Not oRow Is Nothing Then
+                oRet = New NGEPMListBoxCell(oRow.Cells(iCol))
+            End If
+
+            Return oRet
+        End Get
         Set(ByVal Value As Object)
             ' Indices outside 0 to ListCount - 1 are ignored without error.
             If iRow > -1 AndAlso iRow < ListCount Then
@@ -690,19 +706,6 @@ ExitFunction:
     End Property
 
 
-    Public ReadOnly Property CellSelectBackColor(ByVal iRow As Integer, ByVal iCol As Integer) As System.Drawing.Color
-
-        Get
-            Dim oGridRow As Infragistics.Win.UltraWinGrid.UltraGridRow
-            oGridRow = GetRowByKey(iRow)
-            If oGridRow Is Nothing Then
-                Return AsGrid.DisplayLayout.Override.SelectedCellAppearance.BackColor
-            Else
-                Return oGridRow.Cells(iCol).SelectedAppearance.BackColor
-            End If
-        End Get
-
-    End Property
 
 
 

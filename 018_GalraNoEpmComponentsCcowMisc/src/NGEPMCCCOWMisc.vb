@@ -71,22 +71,20 @@ Public Class NGEPMCCCOWMisc
 
     Get
       If mcDefinedMessage.Count > 0 Then
-        Return DirectCast(mcDefinedMessage(iKey), String)
+        ' The list counts from 0; the key counts from 1.
+        Return DirectCast(mcDefinedMessage(iKey - 1), String)
       Else
         Return String.Empty
       End If
     End Get
     Set(ByVal Value As String)
-      mcDefinedMessage(iKey) = Value
+      mcDefinedMessage(iKey - 1) = Value
     End Set
   End Property
 
   Public Sub CCOWDefinedMessageDestroy()
     If Not mcDefinedMessage Is Nothing Then
-      For Each nm As GalraNo.Epm.Collections.ValueKeyCollection In mcDefinedMessage
-        nm.Clear()
-        nm = Nothing
-      Next
+      mcDefinedMessage.Clear()
       ' Until InitializeCollection is called again, CCOWBuildDefinedMessage returns Nothing.
       mcDefinedMessage = Nothing
     End If

@@ -27,7 +27,7 @@ Public Enum AgeComboSelections
 End Enum
 
 ''' <summary>
-''' Values run from 1 to 23 with no zero member, so an unassigned variable matches no claim type.
+''' Values run from 1 to 25 with no zero member, so an unassigned variable matches no claim type.
 ''' </summary>
 Public Enum ClaimTypeEnum
 	ngClaimTypeSelfpay = 1
@@ -53,6 +53,8 @@ Public Enum ClaimTypeEnum
 	ngClaimTypeVeteranAdministrationPlan = 21
 	ngClaimTypeWorkersCompHealthClaim = 22
 	ngClaimTypeMutuallyDefined = 23
+	ngClaimTypeDentMaintOrg = 24
+	ngClaimTypeFedEmpPrg = 25
 End Enum
 
 ''' <summary>

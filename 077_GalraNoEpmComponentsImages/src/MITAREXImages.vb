@@ -75,7 +75,8 @@ Partial Public Class MITAREXImages
 
             oConv = New System.Drawing.ImageConverter
 
-            oImage = oConv.ConvertFrom(oCursors)
+            ' An icon converts to its bitmap (Mono's ImageConverter takes no icon).
+            oImage = If(oCursors Is Nothing, oConv.ConvertFrom(oCursors), oCursors.ToBitmap())
 
         Finally
             ' Runs even when the lookup or conversion throws, so the cursor's icon handle is

@@ -18,11 +18,23 @@ namespace GalraNo.Hie.Configuration
     {
     }
 
-    public UpgradeActivity(ActivityIndicator activityIndicator, double upgradeVersion, string description)
+    /// <param name="release">The version the step upgrades to.</param>
+    /// <param name="comment">What the step did.</param>
+    public UpgradeActivity(ActivityIndicator activityIndicator, double release, string comment)
     {
-      UpgradeVersion = upgradeVersion;
+      UpgradeVersion = release;
       ActivityIndicator = activityIndicator;
-      Description = description;
+      Description = comment;
+    }
+
+    /// <summary>
+    /// For callers that name the properties they set (Description, and UpgradeVersion where known).
+    /// </summary>
+    public UpgradeActivity(ActivityIndicator activityIndicator, string Description, double UpgradeVersion = 0)
+    {
+      this.UpgradeVersion = UpgradeVersion;
+      this.ActivityIndicator = activityIndicator;
+      this.Description = Description;
     }
 
     public UpgradeActivity(ActivityIndicator activityIndicator, double upgradeVersion, string upgradeCodeBaseVersion, string description)

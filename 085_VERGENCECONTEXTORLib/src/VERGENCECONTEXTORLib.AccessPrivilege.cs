@@ -13,6 +13,14 @@ namespace VERGENCECONTEXTORLib
 
 		ApGet,
 
-		ApSet
+		ApSet,
+
+		/// <summary>
+		/// The names another version of the library gives the same privileges (GalraNo.Ccow uses
+		/// them): Share reads the subject, Coordinate also sets it.
+		/// </summary>
+		Share = ApGet,
+
+		Coordinate = ApSet
 	}
 }

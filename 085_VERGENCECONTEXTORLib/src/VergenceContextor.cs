@@ -47,6 +47,17 @@ namespace VERGENCECONTEXTORLib {
         CsParticipating = 2,
         
         CsSuspended = 3,
+
+        /// <summary>
+        /// The names another version of the library gives the same states (GalraNo.Ccow uses them).
+        /// </summary>
+        ebroken = CsNotRunning,
+
+        eactive = CsParticipating,
+
+        csParticipating = CsParticipating,
+
+        esuspended = CsSuspended,
     }
 
     [GuidAttribute("D2579684-7831-11D3-872D-0060B0B5E137")]
@@ -57,6 +68,15 @@ namespace VERGENCECONTEXTORLib {
         UrCancel = 2,
         
         UrBreak = 3,
+
+        /// <summary>
+        /// The names another version of the library gives the same responses (GalraNo.Ccow uses them).
+        /// </summary>
+        ContextCommit = UrCommit,
+
+        ContextCancel = UrCancel,
+
+        ContextBreak = UrBreak,
     }
     
     /// <summary>
@@ -113,6 +133,19 @@ namespace VERGENCECONTEXTORLib {
         
         [DispId(9)]
         void SetSurveyResponse([MarshalAs(UnmanagedType.BStr)] [In()] string reason);
+
+        /// <summary>
+        /// The properties the library's callers read and set (GalraNo.Ccow): the joined name, the
+        /// subjects the application is told about, its state and the context as it now stands.
+        /// They follow the methods, so the slots above keep their order.
+        /// </summary>
+        string Name { [return: MarshalAs(UnmanagedType.BStr)] get; }
+
+        string NotificationFilter { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        ContextorState State { get; }
+
+        ContextItemCollection CurrentContext { [return: MarshalAs(UnmanagedType.Interface)] get; }
     }
 
     [ComImportAttribute()]
@@ -198,6 +231,22 @@ namespace VERGENCECONTEXTORLib {
         [DispId(7)]
         [return: MarshalAs(UnmanagedType.Interface)]
         ContextItem Clone();
+
+        /// <summary>
+        /// The item's name ("subject.role.prefix" and the suffix where one is given), its value and
+        /// the parts its name is built from, as the library's callers read and set them.
+        /// </summary>
+        string Name { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        string Value { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        string Subject { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        string Role { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        string Prefix { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        string Suffix { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
     }
     
     [DefaultMemberAttribute("Item")]
@@ -389,6 +438,14 @@ namespace VERGENCECONTEXTORLib {
         
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         public virtual extern void CancelContextChange();
+
+        public virtual extern string Name { [MethodImplAttribute(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; }
+
+        public virtual extern string NotificationFilter { [MethodImplAttribute(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImplAttribute(MethodImplOptions.InternalCall)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        public virtual extern ContextorState State { [MethodImplAttribute(MethodImplOptions.InternalCall)] get; }
+
+        public virtual extern ContextItemCollection CurrentContext { [MethodImplAttribute(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
     }
 
     [ComImportAttribute()]

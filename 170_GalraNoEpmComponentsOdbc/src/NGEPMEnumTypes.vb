@@ -9,6 +9,9 @@ Public Enum DBMSList
   ngSQLNative = 5
   DBMS_RBS = 6
   DB2 = 7
+  ' Another version's names for the same systems (017 ActiveStations, 013 BbpSupport).
+  ORACLE = ngOracle
+  eSQL = ngSqlServer
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.

@@ -247,6 +247,15 @@ Public Enum TransTypeFormat
     siTimeMinToHours = 185
     SITMEDIT = 186
     siVariableTextFmt = 187
+    ' The ids of the active station row (017 ActiveStations): passed as they are, untrimmed.
+    SQLSERVERLEADINGSPACE = 188
+    ' Another version's names for the same formats (013 BbpSupport): text, whole numbers, money;
+    ' a date already written as text is passed as text.
+    Str_Renamed = mmFormatText
+    eChar = mmFormatText
+    eDateString = mmFormatText
+    Num = mmFormatInt
+    Currency = mmFormatMoney
 End Enum
 
 'Sets the type of signature format that is to be used.

@@ -662,6 +662,23 @@ Public Enum EnterprisePreferenceKeyID
 	mmRequireEffLoc = 4178
 	USE_SELF_PAY_PREF = 4179
 	CLAIM_PAID_INS_DEF = 4180
+	' Load of an active station row in any practice of the user (017 ActiveStations).
+	ngpUserSpecificPreferences = 4181
+	' Another version's names for the person's client-defined field captions (143 SignificantEvents).
+	PersonUD1 = mmEntDefinedDemo1Caption
+	PersonUD2 = mmEntDefinedDemo2Caption
+	PersonUD3 = mmEntDefinedDemo3Caption
+	PersonUD4 = mmEntDefinedDemo4Caption
+	PersonUD5 = mmEntDefinedDemo5Caption
+	PersonUD6 = mmEntDefinedDemo6Caption
+	PersonUD7 = mmEntDefinedDemo7Caption
+	PersonUD8 = mmEntDefinedDemo8Caption
+	PersonUD9 = mmEntDefinedDemo9Caption
+	PersonUD10 = mmEntDefinedDemo10Caption
+	PersonUD11 = mmEntDefinedDemo11Caption
+	PersonUD12 = mmEntDefinedDemo12Caption
+	PersonUD13 = mmEntDefinedDemo13Caption
+	PersonUD14 = mmEntDefinedDemo14Caption
 End Enum
 
 ''' <summary>

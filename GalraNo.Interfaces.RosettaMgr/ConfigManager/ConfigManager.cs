@@ -76,7 +76,8 @@ namespace GalraNo.Interfaces.RosettaMgr
             }
 
             General = GeneralSettings.FromXml(section.Element("general"));
-            Database = DatabaseInfo.FromXml(section.Element("database"));
+            // A file without a database element (before the single-database conversion) has none.
+            Database = section.Element("database") == null ? null : DatabaseInfo.FromXml(section.Element("database"));
             Agents = new List<AgentInformation>();
             XElement agents = section.Element("agents");
             if (agents != null)
@@ -104,7 +105,7 @@ namespace GalraNo.Interfaces.RosettaMgr
                 document.Root.Add(section);
             }
             Replace(section, General.ToXml());
-            Replace(section, Database.ToXml("database"));
+            if (Database != null) Replace(section, Database.ToXml("database"));
             Replace(section, new XElement("agents", Agents.Select(a => a.ToXml(Database))));
             Replace(section, AlertSystemConfiguration.ToXml());
             Replace(section, FTPConfiguration.ToXml());
@@ -141,6 +142,12 @@ namespace GalraNo.Interfaces.RosettaMgr
             XElement agents = document.Root.Element("rosettaSection").Element("agents");
             return agents == null ? null
                 : agents.Elements("agent").FirstOrDefault(a => string.Equals((string)a.Attribute("name"), agentName, StringComparison.OrdinalIgnoreCase));
+        }
+
+        /// <summary>The agent entry an agent element of a configuration file describes.</summary>
+        public AgentInformation ParseAgent(System.Xml.XmlNode agentNode)
+        {
+            return AgentInformation.FromXml(XElement.Parse(agentNode.OuterXml), Database);
         }
 
         private static void Replace(XElement section, XElement element)
@@ -226,6 +233,12 @@ namespace GalraNo.Interfaces.RosettaMgr
                 return other != null && string.Equals(DSN, other.DSN, StringComparison.OrdinalIgnoreCase)
                     && string.Equals(UserID, other.UserID, StringComparison.OrdinalIgnoreCase)
                     && Password == other.Password;
+            }
+
+            /// <summary>The DSN, with the server and database behind it where known.</summary>
+            public override string ToString()
+            {
+                return string.IsNullOrEmpty(Server) ? DSN : string.Format("{0} ({1}\\{2})", DSN, Server, DatabaseName);
             }
 
             public override int GetHashCode()

@@ -1,5 +1,6 @@
 using System;
 using VERGENCECONTEXTORLib;
+using Microsoft.VisualBasic;
 
 namespace GalraNo.Ccow.Basic
 {
@@ -168,7 +169,7 @@ namespace GalraNo.Ccow.Basic
             {
                 // The item name is built by the contextor's item object from subject, role, prefix
                 // and resolved suffix, so the format rules live there.
-                ContextItem item = new ContextItemClass();
+                ContextItem item = (ContextItem)Interaction.CreateObject(ContextorWrapper.ContextItemProgId);
                 item.Subject = this.IdSubject;
                 item.Role = this.IdRole;
                 item.Prefix = this.IdPrefix;
@@ -359,8 +360,8 @@ namespace GalraNo.Ccow.Basic
                 try
                 {
                     this.Manager.Contextor.StartContextChange();
-                    ContextItemCollection items = new ContextItemCollectionClass();
-                    ContextItem itemIdSubject = new ContextItemClass();
+                    ContextItemCollection items = (ContextItemCollection)Interaction.CreateObject(ContextorWrapper.ContextItemCollectionProgId);
+                    ContextItem itemIdSubject = (ContextItem)Interaction.CreateObject(ContextorWrapper.ContextItemProgId);
                     itemIdSubject.Name = this.IdName;
                     itemIdSubject.Value = value;
                     items.Add(itemIdSubject);
@@ -369,7 +370,7 @@ namespace GalraNo.Ccow.Basic
                     // from the raw fields plus AppSuffix rather than the resolved suffix.
                     if (this.CcowUserIdSource == 2)
                     {
-                        ContextItem itemSourceId = new ContextItemClass();
+                        ContextItem itemSourceId = (ContextItem)Interaction.CreateObject(ContextorWrapper.ContextItemProgId);
                         itemSourceId.Name = m_IdSubject + "." + m_IdRole + "." + m_IdPrefix + "." + m_AppSuffix;
                         itemSourceId.Value = this.Application;
 

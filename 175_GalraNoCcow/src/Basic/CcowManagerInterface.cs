@@ -8,6 +8,7 @@ using System.Diagnostics.CodeAnalysis;
 using System.Reflection;
 using System.Runtime.InteropServices;
 using VERGENCECONTEXTORLib;
+using Microsoft.VisualBasic;
 
 namespace GalraNo.Ccow.Basic
 {
@@ -23,6 +24,11 @@ namespace GalraNo.Ccow.Basic
 
         // error checking value
         private static bool? m_IsCcowInstalled;
+
+        // CCOW interface versions (CcowConfiguration.CcowInterfaceValue): 1.1 names the patient
+        // by the Alternate prefix, 1.5 by MRN.
+        public const int Version11 = 1;
+        public const int Version15 = 2;
 
         // app and user and patient subjects
         private CcowContextSubject_Patient m_PatientInternal;
@@ -57,14 +63,15 @@ namespace GalraNo.Ccow.Basic
                     }
                     try
                     {
-                        var c = new ContextorClass();
+                        var c = (Contextor)Interaction.CreateObject(ContextorWrapper.ContextorProgId);
                         // A throwaway join attempt whose only purpose is to provoke a COM error.
                         // Only the "class not registered" code marks CCOW as absent; any other
                         // COMException leaves the cached value true.
                         c.Run("123456789012345678901234567890123456789012345678901234567890123456789012345678901234567890123456789012345678901234567890123456789012345678901234567890", "", false, "");
                         // Only reached when Run does not throw, so the COM object is not released
                         // on the exception path.
-                        Marshal.ReleaseComObject(c);
+                        if (Marshal.IsComObject(c))
+                            Marshal.ReleaseComObject(c);
                     }
                     catch (COMException e)
                     {
@@ -476,6 +483,29 @@ namespace GalraNo.Ccow.Basic
         #endregion Static Helpers
 
         #region Methods
+
+        /// <summary>
+        /// Joins the context under the application label (with an instance number asked for where
+        /// UseApplicationInstanceNumber is set) and takes part in its changes for the enabled
+        /// subjects. Nothing is joined while CCOW is turned off.
+        /// </summary>
+        public virtual void Join(string passcode)
+        {
+            if (!UseCCOW)
+                return;
+            if (!IsValidPasscode(passcode))
+                CcowException.Throw("Invalid application passcode.");
+            if (!IsValidApplicationLabel(ApplicationLabel))
+                CcowException.Throw("Invalid application label [" + ApplicationLabel + "]");
+
+            ContextorWrapper contextor = new ContextorWrapper();
+            contextor.Pending += OnPendingContextChange;
+            contextor.Committed += OnCommittedContextChange;
+            contextor.Canceled += OnCanceledContextChange;
+            contextor.Run(UseApplicationInstanceNumber ? ApplicationLabel + "#" : ApplicationLabel, passcode, true, NotificationFilter);
+            Contextor = contextor;
+            EventFiring.FireEvent("connection status change (state=" + ConnectionState.ToString() + ")", this, ConnectionStatusChange);
+        }
 
         public virtual void Suspend()
         {

@@ -1,6 +1,7 @@
 using System;
 using VERGENCECONTEXTORLib;
 using System.Runtime.InteropServices;
+using Microsoft.VisualBasic;
 namespace GalraNo.Ccow.Basic
 {
     /// <summary>
@@ -10,9 +11,9 @@ namespace GalraNo.Ccow.Basic
     class ContextorWrapper : IContextor, IDisposable
     {
         /// <summary>
-        /// Vergence ContextorClass class object
+        /// Vergence Contextor object
         /// </summary>
-        ContextorClass Contextor
+        Contextor Contextor
         {
             get
             {
@@ -24,7 +25,15 @@ namespace GalraNo.Ccow.Basic
             }
         }
 
-        private ContextorClass m_Contextor;
+        private Contextor m_Contextor;
+
+        /// <summary>
+        /// ProgIds of the contextor library's creatable classes. There is no COM here: CreateObject
+        /// makes the class registered under the ProgId.
+        /// </summary>
+        internal const string ContextorProgId = "VergenceContextor.Contextor";
+        internal const string ContextItemProgId = "VergenceContextor.ContextItem";
+        internal const string ContextItemCollectionProgId = "VergenceContextor.ContextItemCollection";
 
         /// <summary>
         /// Fails with a specific message when the contextor COM class is not registered. Every
@@ -34,7 +43,7 @@ namespace GalraNo.Ccow.Basic
         {
             try
             {
-                Contextor = new ContextorClass();
+                Contextor = (Contextor)Interaction.CreateObject(ContextorProgId);
             }
             catch (Exception e)
             {
@@ -310,7 +319,9 @@ namespace GalraNo.Ccow.Basic
         {
             if (m_Contextor != null)
             {
-                Marshal.ReleaseComObject(m_Contextor);
+                // A contextor made as a managed class is no COM object to release.
+                if (Marshal.IsComObject(m_Contextor))
+                    Marshal.ReleaseComObject(m_Contextor);
                 GC.SuppressFinalize(this);
             }
         }

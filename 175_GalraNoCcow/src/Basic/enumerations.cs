@@ -91,7 +91,41 @@ namespace GalraNo.Ccow.Basic
         ActionNotAllowed = unchecked((int)0x80000224),
         FilterNotSet = unchecked((int)0x80000225),
         NotImplemented = unchecked((int)0x80004001),
-        GeneralFailure = unchecked((int)0x80004005)
+        GeneralFailure = unchecked((int)0x80004005),
+
+        // The names another version gives the same codes (the long descriptions use them).
+        AttemptToPublishBeforeEndingTransaction = ChangesNotEnded,
+        ContextCouponMismatch = InvalidContextCoupon,
+        ContextManagementFailure = GeneralFailure2,
+        ContextManagerNotSet = reserved2,
+        DataValueMismatch = NameValueCountMismatch,
+        MethodNotApplicableBeforeTransactionStarted = NotInTransaction,
+        DataHasBeenSet = TransactionInProgress,
+        InvalidDataName = UnknownItemName,
+        InvalidParticipantCoupon = UnknownParticipant,
+        MaximumNumberOfParticipantsReached = TooManyParticipants,
+        ParticipantSurveyResponseUnavailable = AcceptNotPossible,
+        InvalidDataNameFormat = BadNameFormat,
+        InvalidDataType = BadItemType,
+        InvalidDataValue = BadItemValue,
+        InvalidDataContext = InvalidTransaction,
+        NotApplicableAfterTransactionEnded = UndoNotPossible,
+        NotApplicableForUnjoinedApplications = ChangesNotPossible,
+        NotApplicableForNonInstigatorParticipants = ChangesNotAllowed,
+        SignatureAuthenticationFailed = AuthenticationFailed,
+        UnknownLogon = LogonNotFound,
+        UnsupportedUserAuthenticationDataFormat = UnknownDataFormat,
+        InvalidBindeeCoupon = UnknownBindee,
+        MalformedPublicKey = ImproperKeyFormat,
+        UnauthenticatedBindee = BindingRejected,
+        MalformedMAC = ImproperMACFormat,
+        InvalidPropertyName = UnknownPropertyName,
+        InvalidPropertyValueType = BadPropertyType,
+        InvalidPropertyValueFormat = BadPropertyValue,
+        MultipleSetContextApplication = AlreadyJoined,
+        TransactionPending = ActionNotPossible,
+        NotApplicableDuringSetContext = ActionNotAllowed,
+        DataFilterNotSet = FilterNotSet
     }
 
     /// <summary>

@@ -1,0 +1,129 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Xml.Linq;
+using GalraNo.Core;
+using GalraNo.Data;
+using GalraNo.Hie.Configuration;
+using GalraNo.Interfaces.AgentsConfigUpgrade;
+using Xunit;
+
+namespace GalraNo.Interfaces.Tests
+{
+    /// <summary>
+    /// 203: the agents configuration upgrade rewrites RosettaMgr.Exe.Config version by version and
+    /// the agents' options in their database (local PostgreSQL of db/setup.sh, DSN Interface58UD2).
+    /// </summary>
+    public class AgentsConfigUpgradeTests : IDisposable
+    {
+        private const string Dsn = "Interface58UD2";
+        private const string User = "testuser";
+        private const string Password = "<password>";
+
+        private readonly string path = Path.Combine(Path.GetTempPath(), "RosettaMgr.Exe." + Guid.NewGuid().ToString("N") + ".Config");
+        private readonly string ccdAgent = "Ccd Out " + Guid.NewGuid().ToString("N").Substring(0, 8);
+        private readonly string labAgent = "Lab In " + Guid.NewGuid().ToString("N").Substring(0, 8);
+
+        public void Dispose()
+        {
+            if (File.Exists(path)) File.Delete(path);
+            using (DatabaseClient client = Open())
+            {
+                foreach (string name in new[] { ccdAgent, labAgent })
+                {
+                    client.ExecuteNonQuery("DELETE FROM configuration_options WHERE instance_name = @n", new SmartParam("@n", name));
+                    client.ExecuteNonQuery("DELETE FROM intrf_interface_ids WHERE interface_name = @n", new SmartParam("@n", name));
+                }
+            }
+        }
+
+        private static DatabaseClient Open()
+        {
+            return new DatabaseClient(new InstanceMgr("RosettaMgr"), Dsn, User, Password);
+        }
+
+        private void WriteConfig(string minorVersion, string alertType)
+        {
+            XElement alert = new XElement("alert", new XAttribute("id", "1"));
+            if (alertType != null) alert.Add(new XElement("alertType", alertType));
+            new XDocument(new XElement("configuration",
+                new XElement("appSettings", new XElement("add", new XAttribute("key", "k"), new XAttribute("value", "v"))),
+                new XElement("rosettaSection", new XAttribute("version", "5.8.2"), new XAttribute("minorVersion", minorVersion),
+                    new XElement("database", new XAttribute("dsn", Dsn), new XAttribute("user", User), new XAttribute("password", Password),
+                        new XAttribute("server", "127.0.0.1"), new XAttribute("database", "interface58ud2")),
+                    new XElement("agents",
+                        new XElement("agent", new XAttribute("name", ccdAgent), new XAttribute("agentType", "CCD Export File"),
+                            new XAttribute("agentClass", "DotNetExportAgent"), new XAttribute("assembly", "ItemPool.dll")),
+                        new XElement("agent", new XAttribute("name", labAgent), new XAttribute("agentType", "Lab File Import Agent"),
+                            new XAttribute("agentClass", "DotNetImportAgent"), new XAttribute("assembly", "ItemPool.dll"))),
+                    new XElement("alertConfig", new XElement("alertList", alert))))).Save(path);
+        }
+
+        private string Option(string agent, string key)
+        {
+            using (DatabaseClient client = Open())
+            {
+                return client.ExecuteSmartValue("SELECT option_value FROM configuration_options WHERE instance_name = @n AND key_name = @k",
+                    new SmartParam("@n", agent), new SmartParam("@k", key)).GetString();
+            }
+        }
+
+        [Fact]
+        public void Upgrade_from_5_8_2_0_8_fills_the_agent_alerts_and_the_agents_new_options_and_stamps_1_2()
+        {
+            WriteConfig("0.8", "AgentStoppedAlert");
+            using (DatabaseClient client = Open())
+            {
+                client.ExecuteNonQuery("INSERT INTO intrf_interface_ids (interface_name, agent_type) VALUES (@n, 'CCD Export File')", new SmartParam("@n", ccdAgent));
+                client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES ('Rosetta Interface Engine', @n, 'External_System_Name', '{[Hub]}')", new SmartParam("@n", ccdAgent));
+                client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES ('Rosetta Interface Engine', @n, 'Use_Location_Xref', 'Yes')", new SmartParam("@n", labAgent));
+            }
+
+            UpgradeResult result = new AgentsConfigUpgradeMgr(path, null).Upgrade();
+
+            Assert.Equal(UpgradeResult.UpgradeResultStatus.Success, result.Status);
+            XElement section = XDocument.Load(path).Root.Element("rosettaSection");
+            Assert.Equal("5.8.2", (string)section.Attribute("version"));
+            Assert.Equal("1.2", (string)section.Attribute("minorVersion"));
+            Assert.Equal(new[] { ccdAgent, labAgent },
+                section.Element("alertConfig").Element("alertList").Element("alert").Element("agentList").Elements("agent").Select(a => a.Value));
+            Assert.Equal("v", (string)XDocument.Load(path).Root.Element("appSettings").Element("add").Attribute("value"));
+            Assert.Equal("Yes", Option(ccdAgent, "Include_Patient_Diagnosis_In_Problems_Section"));
+            Assert.Equal("No", Option(ccdAgent, "Include_ClinicalGuidelines_In_PlanofCare"));
+            Assert.Equal("{[External Location ID]}", Option(labAgent, "Location_ID_Option"));
+            Assert.Equal(string.Empty, Option(labAgent, "Use_Location_Xref"));
+        }
+
+        [Fact]
+        public void An_alert_without_its_type_fails_the_run_at_that_unit()
+        {
+            WriteConfig("0.8", null);
+
+            UpgradeResult result = new AgentsConfigUpgradeMgr(path, null).Upgrade();
+
+            Assert.Equal(UpgradeResult.UpgradeResultStatus.Failure, result.Status);
+            Assert.Equal(ActivityIndicator.Error, result.UpgradeActivities.First().ActivityIndicator);
+            Assert.Equal("0.9", (string)XDocument.Load(path).Root.Element("rosettaSection").Attribute("minorVersion"));
+            Assert.Equal(string.Empty, Option(ccdAgent, "Include_ClinicalGuidelines_In_PlanofCare"));
+        }
+
+        [Fact]
+        public void A_file_at_the_last_version_is_left_as_it_is()
+        {
+            WriteConfig("1.2", "AgentStoppedAlert");
+            string before = File.ReadAllText(path);
+
+            UpgradeResult result = new AgentsConfigUpgradeMgr(path, null).Upgrade();
+
+            Assert.Equal(UpgradeResult.UpgradeResultStatus.None, result.Status);
+            Assert.Empty(result.UpgradeActivities);
+            Assert.Equal(before, File.ReadAllText(path));
+        }
+
+        [Fact]
+        public void A_missing_config_file_is_refused()
+        {
+            Assert.Throws<ArgumentException>(() => new AgentsConfigUpgradeMgr(path, null));
+        }
+    }
+}
