@@ -179,7 +179,7 @@ namespace GalraNo.Hie.Gateway.Setup
             var upgradeMgr = new HieGatewayConfigUpgradeMgr(configFilePath, Assembly.Load(new AssemblyName("GalraNo.Hie.Gateway")));
             UpgradeResult results = upgradeMgr.Upgrade();
             // A report is written and opened only when the upgrade manager actually did something.
-            if(results.Status != UpgradeResult.UpgradeResultStatus.NoUpgrade)
+            if(results.Status != UpgradeResult.UpgradeResultStatus.None)
             {
                 String rendered = results.RenderedReport;
                 // This is a relative path, so the report goes to the current working directory.

@@ -19,6 +19,18 @@ namespace GalraNo.Hie.Core.BusinessObjects
 
         public AssigningAuthorityBo AssigningAuthority { get; set; }
 
+        /// <summary>No patient id.</summary>
+        public bool IsEmpty
+        {
+            get { return string.IsNullOrEmpty(PatientId); }
+        }
+
+        /// <summary>The id's assigning authority can be used (it has an OID).</summary>
+        public bool IsValid
+        {
+            get { return AssigningAuthority != null && AssigningAuthority.IsValid; }
+        }
+
         /// <summary>The CX form "id^^^&amp;oid&amp;type".</summary>
         public string ToHl7String()
         {

@@ -27,10 +27,40 @@ namespace GalraNo.Hie.Core.Extensions
             return string.Join(separator, items.Cast<object>().Select(i => Convert.ToString(i)).ToArray());
         }
 
+        /// <summary>The one value as a list of one; an empty list for null.</summary>
+        public static List<T> AsListOrEmpty<T>(this T item)
+        {
+            return item == null ? new List<T>() : new List<T> { item };
+        }
+
         /// <summary>The one value as an array of one.</summary>
         public static T[] AsArray<T>(this T item)
         {
             return new[] { item };
+        }
+
+        /// <summary>The items as a list; an empty list for null.</summary>
+        public static List<T> ToListOrEmpty<T>(this IEnumerable<T> items)
+        {
+            return items == null ? new List<T>() : items.ToList();
+        }
+
+        /// <summary>The first item that matches; the default where none does.</summary>
+        public static T Find<T>(this T[] items, Predicate<T> match)
+        {
+            return Array.Find(items, match);
+        }
+
+        /// <summary>The items that match, as a list.</summary>
+        public static List<T> FindAll<T>(this T[] items, Predicate<T> match)
+        {
+            return new List<T>(Array.FindAll(items, match));
+        }
+
+        /// <summary>The first item; the default for null or for no items.</summary>
+        public static T SafeFirstOrDefault<T>(this IEnumerable<T> items)
+        {
+            return items == null ? default(T) : items.FirstOrDefault();
         }
 
         public static T SecondOrDefault<T>(this IEnumerable<T> items)

@@ -16,6 +16,34 @@ namespace GalraNo.Hie.Core.Extensions
             return string.Format(CultureInfo.InvariantCulture, format, args);
         }
 
+        /// <summary>The value read in the first of the formats that fits; null where none does.</summary>
+        public static DateTime? ParseToDateOrNull(this string value, params string[] formats)
+        {
+            DateTime result;
+            if (!string.IsNullOrEmpty(value) &&
+                DateTime.TryParseExact(value.Trim(), formats, CultureInfo.InvariantCulture, DateTimeStyles.None, out result))
+                return result;
+            return null;
+        }
+
+        /// <summary>The time as an HL7 DTM to the second: yyyyMMddHHmmss.</summary>
+        public static string ToHl7DtmString(this DateTime value)
+        {
+            return value.ToString("yyyyMMddHHmmss", CultureInfo.InvariantCulture);
+        }
+
+        /// <summary>The time in UTC as an HL7 DTM (yyyyMMddHHmmss); null for no time.</summary>
+        public static string ToUtcHl7DtmString(this DateTime? value)
+        {
+            return value.HasValue ? value.Value.ToUniversalTime().ToHl7DtmString() : null;
+        }
+
+        /// <summary>The date as HL7 writes a date: yyyyMMdd.</summary>
+        public static string ToHl7DateString(this DateTime value)
+        {
+            return value.ToString("yyyyMMdd", CultureInfo.InvariantCulture);
+        }
+
         private static readonly string[] Hl7DtmFormats =
         {
             "yyyyMMddHHmmss.FFFFzzz", "yyyyMMddHHmmsszzz", "yyyyMMddHHmmzzz", "yyyyMMddHHzzz",
@@ -66,6 +94,18 @@ namespace GalraNo.Hie.Core.Extensions
         public static void RemoveIfExists(this XElement element, XName name)
         {
             element.Element(name).RemoveIfExists();
+        }
+    }
+}
+
+namespace GalraNo.Hie.Core.Extensions
+{
+    public static class UriExtensions
+    {
+        /// <summary>True for an https address.</summary>
+        public static bool IsSecure(this System.Uri uri)
+        {
+            return uri != null && uri.IsAbsoluteUri && uri.Scheme == System.Uri.UriSchemeHttps;
         }
     }
 }

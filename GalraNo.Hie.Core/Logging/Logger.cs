@@ -9,3 +9,14 @@ namespace GalraNo.Hie.Core.Logging
         public static void Error(string message) { GalraNo.Core.Logging.Logger.Error(message); }
     }
 }
+
+namespace GalraNo.Hie.Core.Logging
+{
+    /// <summary>Which logging a service's behaviours write through: log4net, or GalraNo.Core's log writers.</summary>
+    public enum LogFramework
+    {
+        Log4Net,
+        LogWriter,
+        log4net = Log4Net
+    }
+}

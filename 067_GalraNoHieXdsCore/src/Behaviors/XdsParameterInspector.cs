@@ -164,7 +164,7 @@ namespace GalraNo.Hie.Xds.Core.Behaviors
                         // The hash is recomputed for every matching slot instead of once per
                         // document. The result is the same either way, because the content does
                         // not change between iterations.
-                        var hash = XdsHelpers.CalculateHash(doc.Value);
+                        var hash = Core.XdsHelpers.CalculateHash(doc.Value);
                         // The comparison ignores case, so a declared hash in upper-case hex
                         // matches a computed hash in lower-case hex.
                         if (!slot.ValueList.Value[0].Equals(hash, System.StringComparison.InvariantCultureIgnoreCase))

@@ -1,6 +1,7 @@
 using System.Configuration;
 
 using GalraNo.Hie.Configuration.Attributes;
+using GalraNo.Hie.Configuration.ConfigSections;
 using GalraNo.Hie.Configuration.ConfigSections.Server;
 
 namespace GalraNo.Hie.Xds.Core.Configuration {

@@ -258,7 +258,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
         /// </summary>
         private DocumentRegistry_RegistryStoredQueryResponse CreateStoredQueryResponse(dynamic responseBusinessObject)
         {
-            if (this.queryResponse.QueryResponseStatus == QueryResponseStatus.Success)
+            if (this.queryResponse.QueryResponseStatus == ResponseStatus.Success)
             {
                 return new DocumentRegistry_RegistryStoredQueryResponse(CreateAdhocQueryResponse(responseBusinessObject));
             }

@@ -73,7 +73,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
     /// Out-of-range indexes and empty lists give an empty string rather than an exception. Throws
     /// when slot or its ValueList is null.
     /// </summary>
-    public static string GetValueListValue(this SlotType1 slot, uint valueIndex)
+    public static string GetValueListValue(this SlotType1 slot, uint valueIndex = 0)
     {
       if (slot.ValueList.Value.IsNullOrEmpty())
       {

@@ -4,14 +4,10 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
     using System.Collections.Generic;
     using System.Linq;
     using BusinessLayer;
-    using Core;
-    using Core.BusinessObjects;
-    using Core.Extensions;
-    using Core.Selectors;
-    using Errors;
+    using GalraNo.Hie.Core;
+    using GalraNo.Hie.Core.BusinessObjects;
+    using GalraNo.Hie.Core.Extensions;
     using ExternalServiceTypes.EbXml;
-    using Model;
-    using Model.Xds;
 
 
     /// <summary>

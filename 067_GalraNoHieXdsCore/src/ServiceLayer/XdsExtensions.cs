@@ -26,7 +26,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
             return slots.Find(GetSlotName(parameterName));
         }
 
-        public static string GetValueListValue(this SlotType1[] slots, XdsSlotName slotType, uint valueListValueIndex)
+        public static string GetValueListValue(this SlotType1[] slots, XdsSlotName slotType, uint valueListValueIndex = 0)
         {
             return slots.GetValueListValue(GetSlotName(slotType), valueListValueIndex);
         }

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using GalraNo.Hie.Model.PatientServices;
 using GalraNo.Hie.Model.PatientServices.Server;
 using GalraNo.Hie.Core.Extensions;
 using GalraNo.Hie.Core.BusinessObjects;

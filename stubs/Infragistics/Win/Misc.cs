@@ -1,5 +1,7 @@
-// Stand-in for the Infragistics WinForms Misc controls (Infragistics.Win.Misc): the label and the
-// panel, as plain WinForms controls with the Infragistics appearance where callers set one.
+// Stand-in for the Infragistics WinForms Misc controls (Infragistics.Win.Misc): the label, the
+// panel, the group box and the button, as plain WinForms controls with the Infragistics appearance
+// where callers set one.
+using System.ComponentModel;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.Misc
@@ -20,5 +22,20 @@ namespace Infragistics.Win.Misc
         public Panel ClientArea { get; private set; }
 
         public Appearance Appearance { get; set; } = new Appearance();
+    }
+
+    public enum GroupBoxBorderStyle { Default, None, Rectangular3D, RectangularSolid, Rounded }
+
+    public class UltraGroupBox : GroupBox, ISupportInitialize
+    {
+        public Appearance Appearance { get; set; } = new Appearance();
+        public GroupBoxBorderStyle BorderStyle { get; set; }
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+
+    public class UltraButton : Button
+    {
+        public new Appearance Appearance { get; set; } = new Appearance();
     }
 }

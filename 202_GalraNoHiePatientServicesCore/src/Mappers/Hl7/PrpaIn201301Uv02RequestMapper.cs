@@ -23,9 +23,9 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
     /// </summary>
     public class PrpaIn201301Uv02RequestMapper : NullAwareMapper<CreateOrUpdatePatientRequestBo, PrpaIn201301Uv02Request>
     {
-        private IMapper<Model.PatientServices.Patient, PRPA_MT201301UV02Patient> patientMapper;
+        private IMapper<Hie.Model.PatientServices.Patient, PRPA_MT201301UV02Patient> patientMapper;
 
-        public PrpaIn201301Uv02RequestMapper(IMapper<Model.PatientServices.Patient, PRPA_MT201301UV02Patient> patientMapper)
+        public PrpaIn201301Uv02RequestMapper(IMapper<Hie.Model.PatientServices.Patient, PRPA_MT201301UV02Patient> patientMapper)
         {
             this.patientMapper = patientMapper;
         }

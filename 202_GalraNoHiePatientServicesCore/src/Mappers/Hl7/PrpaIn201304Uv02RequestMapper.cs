@@ -17,13 +17,13 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
         /// <summary>
         /// Builds the surviving patient placed in subject1 of the registration event.
         /// </summary>
-        private readonly IMapper<Model.PatientServices.Patient, PRPA_MT201303UV02Patient> patientMapper;
+        private readonly IMapper<Hie.Model.PatientServices.Patient, PRPA_MT201303UV02Patient> patientMapper;
 
         /// <summary>
         /// Lets a caller supply the patient mapper; the parameterless constructor uses
         /// PRPA_MT201304UV02PatientMapper.
         /// </summary>
-        public PrpaIn201304Uv02RequestMapper(IMapper<Model.PatientServices.Patient, PRPA_MT201303UV02Patient> patientMapper)
+        public PrpaIn201304Uv02RequestMapper(IMapper<Hie.Model.PatientServices.Patient, PRPA_MT201303UV02Patient> patientMapper)
         {
             this.patientMapper = patientMapper;
         }

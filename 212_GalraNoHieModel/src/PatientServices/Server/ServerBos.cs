@@ -13,7 +13,17 @@ namespace GalraNo.Hie.Model.PatientServices.Server
         CommitError,
         ApplicationError,
         ApplicationAccept,
-        ApplicationReject
+        ApplicationReject,
+
+        // The same codes as the HL7 v3 mappers (part 202) name them.
+        AcceptContinue = CommitAccept,
+        Continue = CommitReject,
+        Reject = CommitError,
+        Error = ApplicationError,
+        Accept = ApplicationAccept,
+        NotAccepted = ApplicationReject,
+        Success = ApplicationAccept,
+        AcceptAckCommitAccept = ApplicationAccept
     }
 
     /// <summary>
@@ -23,7 +33,12 @@ namespace GalraNo.Hie.Model.PatientServices.Server
     {
         Error,
         Warning,
-        Informational
+        Informational,
+
+        // The same levels as the HL7 v3 mappers (part 202) name them.
+        Full = Error,
+        Minimum = Warning,
+        Standard = Informational
     }
 
     public interface IMessageHeader

@@ -1,0 +1,225 @@
+// The HIE gateway admin channel (IHieGatewayConfiguration): request and data contracts, written from the admin site's
+// calls with the members they use.
+using System;
+using System.Collections.Generic;
+using GalraNo.Hie.Gateway.Contracts.Configuration;
+
+namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
+{
+    public partial class GetHieConfigurationRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class SaveConfigurationRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public HieConfiguration HieConfiguration { get; set; }
+    }
+    public partial class ValidateConfigurationRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public object HieConfiguration { get; set; }
+    }
+    public partial class GetDbConfigurationRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class GetDbConfigurationResponse
+    {
+        public string ConnectionString { get; set; }
+    }
+    public partial class SaveDbConfigurationRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public string ConnectionString { get; set; }
+    }
+    public partial class TestDbConfigurationResponse
+    {
+        public bool IsSuccessful { get; set; }
+        public string Message { get; set; }
+    }
+    public partial class GetLoggerConfigurationRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class GetLoggerConfigurationResponse
+    {
+        public Logger HieGatewayLoggerConfiguration { get; set; }
+        public AdvancedLoggingOptions AdvancedLoggingOptions { get; set; }
+    }
+    public partial class SaveLoggerConfigurationRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public Logger HieLoggerConfiguration { get; set; }
+        public AdvancedLoggingOptions AdvancedLoggingOptions { get; set; }
+    }
+    /// <summary>Further logging switches (members not written yet: see the admin site, part 271).</summary>
+    public partial class AdvancedLoggingOptions
+    {
+    }
+    public partial class GetCertificateRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class CertificateDto
+    {
+        public string CertificateName { get; set; }
+    }
+    public partial class CodeSetDto
+    {
+        public string Name { get; set; }
+        public string ExternalId { get; set; }
+    }
+    public partial class LoadCCHITTerminologiesRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public int ExternalSystemId { get; set; }
+    }
+    public partial class PracticeRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class PracticeDto
+    {
+        public string PracticeId { get; set; }
+        public string PracticeName { get; set; }
+        public string City { get; set; }
+        public string Zip { get; set; }
+    }
+    public partial class ProviderMasterRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class ProviderDto
+    {
+        public Guid ProviderId { get; set; }
+        public string FirstName { get; set; }
+        public string LastName { get; set; }
+        public string MiddleName { get; set; }
+    }
+    public partial class ExternalPracticeRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class ExternalPracticeDto : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public string ExternalPracticeId { get; set; }
+        public string PracticeName { get; set; }
+        public string City { get; set; }
+        public string State { get; set; }
+        public int CreatedBy { get; set; }
+        public int ModifiedBy { get; set; }
+        public string DeleteIndicator { get; set; }
+    }
+}
+
+namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ExternalSystem
+{
+    public partial class ExternalSystemsRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class ExternalSystemDto
+    {
+        public int Id { get; set; }
+        public string Name { get; set; }
+    }
+}
+
+namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.HieConsentRule
+{
+    public partial class HieConsentRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class HieConsentRuleDto
+    {
+        public int RuleId { get; set; }
+        public string PracticeId { get; set; }
+        public string ExternalSystemId { get; set; }
+        public string Description { get; set; }
+        public string ConsentTypeCode { get; set; }
+        public string DefaultEffectCode { get; set; }
+        public string EnforceLocalIndicator { get; set; }
+        public string LevelCode { get; set; }
+        public int CreatedBy { get; set; }
+        public int ModifiedBy { get; set; }
+    }
+}
+
+namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
+{
+    public enum HieRecipientTypeDto { Provider, FreeForm }
+    public enum ReferralRecipientDirection { Inbound, Outbound }
+    public partial class HieRecipientDto
+    {
+        public Guid Id { get; set; }
+        public string Email { get; set; }
+        public HieRecipientTypeDto RecipientType { get; set; }
+    }
+    public partial class GetHieRecipientByEmailRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public string EmailAddress { get; set; }
+    }
+    public partial class DoesReferralRecipientExistRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public string EmailAddress { get; set; }
+        public ReferralRecipientDirection Direction { get; set; }
+    }
+    public partial class EmailCredentialsDto
+    {
+        public Guid UniqueId { get; set; }
+        public Guid EmailId { get; set; }
+        public string UserName { get; set; }
+        public string Password { get; set; }
+        public string ServerAddress { get; set; }
+        public int CreatedBy { get; set; }
+        public int ModifiedBy { get; set; }
+    }
+    public partial class InboundReferralRecipientDto
+    {
+        public Guid UniqueId { get; set; }
+        public Guid HieRecipientId { get; set; }
+        public string PracticeId { get; set; }
+        public Guid ProviderId { get; set; }
+        public string DeleteIndicator { get; set; }
+    }
+    public partial class OutboundReferralRecipientDto
+    {
+        public Guid UniqueId { get; set; }
+        public Guid HieRecipientId { get; set; }
+        public string PracticeId { get; set; }
+        public Guid ProviderId { get; set; }
+        public string ExternalPracticeId { get; set; }
+        public string DeleteIndicator { get; set; }
+    }
+    public partial class HieReferralRecipientInfoDto
+    {
+        public Guid HieRecipientId { get; set; }
+        public string EmailAddress { get; set; }
+        public HieRecipientTypeDto RecipientType { get; set; }
+        public string ProviderFirstName { get; set; }
+        public string ProviderLastName { get; set; }
+        public string Practice { get; set; }
+        public string ExternalPractice { get; set; }
+    }
+    public partial class GetInboundHieReferralRecipientsRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+    public partial class GetOutboundHieReferralRecipientsRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+    }
+}
+
+namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
+{
+    /// <summary>The gateway's log4net settings as the admin channel carries them (members not written yet: see the admin site, part 271).</summary>
+    public partial class Logger
+    {
+    }
+}
