@@ -155,13 +155,9 @@ Partial Public Class ZENREROLicense
     Public Function ValidateID(ByVal eProductIndex As Product, ByVal eLimitIndex As Limit, ByVal sID As String) As Boolean
         If Not ValidateLicense(eProductIndex) Then Return False
 
-        mcTrans.Init()
-        mcTrans.Sql = "select count(*) from license_detail where product_id = " & CStr(CInt(eProductIndex)) & _
-                      " and limit_id = " & CStr(CInt(eLimitIndex)) & " and detail_id = '" & EscapeSQL(sID) & "'"
-        mcTrans.GenSQL = 2
-        miRC = gcODBC.DBLoadArray(mcTrans, masSQL, miNumCols, mlNumRows, Nothing)
-
-        If mlNumRows = 1 AndAlso IsNumeric(masSQL(1, 1)) AndAlso CInt(masSQL(1, 1)) > 0 Then Return True
+        If gcODBC.GetDataBaseClient().ExecuteScalar("select count(*) from license_detail where product_id = @product_id and limit_id = @limit_id and detail_id = @detail_id", _
+                New GalraNo.Data.SmartParam("@product_id", CInt(eProductIndex)), New GalraNo.Data.SmartParam("@limit_id", CInt(eLimitIndex)), _
+                New GalraNo.Data.SmartParam("@detail_id", sID)) > 0 Then Return True
         SetLastError("ID " & sID & " is not licensed for " & mobjDefinitions.Limits(eLimitIndex).LimitName & ".")
         Return False
     End Function

@@ -19,7 +19,7 @@ Partial Public Class MITAREXApp
 		msUserID = mcMisc.User
 
 
-		With matCache(PrefCacheID.mmCacheIDPracMstrPrefs)
+		With matCache(CacheNameEnum.ngCacheNamePracticePrefs)
 			' Setting the init timestamp and a zero timer together marks the cache as stale for
 			' the next load.
 			.sLastTimestamp = mmInitTimestamp
@@ -92,7 +92,7 @@ Partial Public Class MITAREXApp
 			.sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
 		End With
 
-		With matCache(PrefCacheID.mmCacheIDUserPrefs)
+		With matCache(CacheNameEnum.ngCacheNameUserPrefs)
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.sWhere = "Where user_id = '" & mcMisc.User & "'"
@@ -105,19 +105,19 @@ Partial Public Class MITAREXApp
 
 		' Scoped to the enterprise, not the practice, so it lists locations across all of the
 		' enterprise's practices.
-		With matCache(PrefCacheID.mmCacheIDEnterprise)  'list of all locations
+		With matCache(CacheNameEnum.ngCacheNameEnterprise)  'list of all locations
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.sWhere = "where enterprise_id = '" & mcMisc.EnterpriseID & "'"
 		End With
 
-		With matCache(PrefCacheID.mmCacheIDASPrefs)
+		With matCache(CacheNameEnum.ngCacheNameASPrefs)
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			' Scoped to both practice and user, so a change of either needs InitWhere again.
 			.sWhere = "Where practice_id = '" & mcMisc.PracticeID & "' and user_id = '" & mcMisc.User & "'"
 		End With
-		With matCache(PrefCacheID.mmCacheIDUserESTooltipPrefs)
+		With matCache(CacheNameEnum.ngCacheNameASTooltipPrefs)
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.sWhere = "Where practice_id = '" & mcMisc.PracticeID & "' and user_id = '" & mcMisc.User & "'"
@@ -126,7 +126,7 @@ Partial Public Class MITAREXApp
 		' The join between provider_practice_mstr and provider_mstr is in the where clause. The
 		' table list for this cache must therefore name both tables. Rows deleted in either table
 		' are excluded, with NULL delete_ind counting as not deleted.
-		With matCache(PrefCacheID.mmCacheIDAttendingProviders)
+		With matCache(CacheNameEnum.ngCacheNameRenderingProviders)
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.sWhere = "where practice_id = '" & mcMisc.PracticeID & "' and attending_ind = 'Y' " _
@@ -134,7 +134,7 @@ Partial Public Class MITAREXApp
 			 & "and (provider_practice_mstr.delete_ind IS NULL OR provider_practice_mstr.delete_ind <> 'Y') " _
 			 & "And (provider_mstr.delete_ind IS NULL OR provider_mstr.delete_ind <> 'Y') "
 		End With
-		With matCache(PrefCacheID.mmCacheIDAttendingProviders1)
+		With matCache(CacheNameEnum.ngCacheNameRenderingProviders1)
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.sWhere = "where practice_id = '" & mcMisc.PracticeID & "' and attending_ind = 'Y' " _
@@ -144,14 +144,14 @@ Partial Public Class MITAREXApp
 		End With
 
 		' Aliases l and lpx must be defined by this cache's table list.
-		With matCache(PrefCacheID.mmCacheIDLocations)
+		With matCache(CacheNameEnum.ngCacheNameLocations)
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.sWhere = "where l.location_id = lpx.location_id " _
 			 & " and lpx.practice_id = '" & mcMisc.PracticeID & "' and (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
 		End With
 
-		With matCache(PrefCacheID.mmCacheIDSchedulingLocations)
+		With matCache(CacheNameEnum.ngCacheNameSchedulingLocations)
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			' With a practice ID, the joins move into sTable and sWhere only filters. In the Else
@@ -198,7 +198,7 @@ Partial Public Class MITAREXApp
 			End If
 		End With
 
-		With matCache(PrefCacheID.mmCacheIDPreferredLocations)
+		With matCache(CacheNameEnum.ngCacheNamePreferredLocations)
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.sWhere = "where l.location_id = lpx.location_id and ulp.practice_id = '" & mcMisc.PracticeID & "' and ulp.practice_id = lpx.practice_id and " _
@@ -207,7 +207,7 @@ Partial Public Class MITAREXApp
 				 & "AND (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y')"
 		End With
 
-		With matCache(PrefCacheID.mmCacheIDPreferredSchedulingLocations)
+		With matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations)
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			If mcMisc.PracticeID <> vbNullString Then
@@ -249,7 +249,7 @@ Partial Public Class MITAREXApp
 			' Resetting the practice master also resets every practice-scoped cache, so all of
 			' them reload together.
 			Case PrefCacheID.mmCacheIDPracMstrPrefs
-				With matCache(PrefCacheID.mmCacheIDPracMstrPrefs)
+				With matCache(CacheNameEnum.ngCacheNamePracticePrefs)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
@@ -303,7 +303,7 @@ Partial Public Class MITAREXApp
 				End With
 
 			Case PrefCacheID.mmCacheIDUserPrefs
-				With matCache(PrefCacheID.mmCacheIDUserPrefs)
+				With matCache(CacheNameEnum.ngCacheNameUserPrefs)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
@@ -313,60 +313,60 @@ Partial Public Class MITAREXApp
 				End With
 
 			Case PrefCacheID.mmCacheIDASPrefs
-				With matCache(PrefCacheID.mmCacheIDASPrefs)
+				With matCache(CacheNameEnum.ngCacheNameASPrefs)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
-			' This ID resets the mmCacheIDUserESTooltipPrefs slot, not a slot of its own.
+			' This ID resets the AS tooltip slot, which InitWhere fills as mmCacheIDUserESTooltipPrefs.
 			Case PrefCacheID.mmCacheIDASTooltipPrefs
-				With matCache(PrefCacheID.mmCacheIDUserESTooltipPrefs)
+				With matCache(CacheNameEnum.ngCacheNameASTooltipPrefs)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
 
 			Case PrefCacheID.mmCacheIDTranCodeMstr
-				With matCache(PrefCacheID.mmCacheIDTranCodeMstr)
+				With matCache(CacheNameEnum.ngCacheNameTranCodeMstr)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
 
 			' Both attending-provider caches share one where clause, so they are reset as a pair.
 			Case PrefCacheID.mmCacheIDAttendingProviders
-				With matCache(PrefCacheID.mmCacheIDAttendingProviders)
+				With matCache(CacheNameEnum.ngCacheNameRenderingProviders)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
-				With matCache(PrefCacheID.mmCacheIDAttendingProviders1)
+				With matCache(CacheNameEnum.ngCacheNameRenderingProviders1)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
 
 			Case PrefCacheID.mmCacheIDLocations
-				With matCache(PrefCacheID.mmCacheIDLocations)
+				With matCache(CacheNameEnum.ngCacheNameLocations)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
 
 			Case PrefCacheID.mmCacheIDSchedulingLocations
-				With matCache(PrefCacheID.mmCacheIDSchedulingLocations)
+				With matCache(CacheNameEnum.ngCacheNameSchedulingLocations)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
 
 			Case PrefCacheID.mmCacheIDPreferredLocations
-				With matCache(PrefCacheID.mmCacheIDPreferredLocations)
+				With matCache(CacheNameEnum.ngCacheNamePreferredLocations)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
 
 			Case PrefCacheID.mmCacheIDPreferredSchedulingLocations
-				With matCache(PrefCacheID.mmCacheIDPreferredSchedulingLocations)
+				With matCache(CacheNameEnum.ngCacheNamePreferredSchedulingLocations)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
 
 			Case PrefCacheID.mmCacheIDEnterprise
-				With matCache(PrefCacheID.mmCacheIDEnterprise)
+				With matCache(CacheNameEnum.ngCacheNameEnterprise)
 					.sLastTimestamp = mmInitTimestamp
 					.lLastTimer = 0
 				End With
@@ -397,7 +397,7 @@ Partial Public Class MITAREXApp
 
 		' iLastRows is the cache's loaded row count. If it is 0, nothing is copied and the result
 		' is the empty array.
-		iTableRows = matCache(PrefCacheID.mmCacheIDTranCodeMstr).iLastRows 'the cache array itself contains all rows in tran_code_mstr
+		iTableRows = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).iLastRows 'the cache array itself contains all rows in tran_code_mstr
 		iRow = 0
 		If iTableRows > 0 Then
 			Select Case eCacheMode
@@ -412,8 +412,8 @@ Partial Public Class MITAREXApp
 					ReDim asCacheData(iColumns, iTableRows)
 					For i = 1 To iTableRows
 						iRow = iRow + 1
-						asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(1, i)
-						asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(4, i)
+						asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(1, i)
+						asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(4, i)
 					Next i
 
 				Case CacheMode.mmCacheModeTranCodeMstr1 'list of trans codes by proc/adj/timely/misc (Activity Log case, tran code modal)
@@ -424,21 +424,21 @@ Partial Public Class MITAREXApp
 						' With sParm3 = "P", rows flagged "Y" in raw column 12 are dropped as well
 						' as inactive ones.
 						If sParm3 = "P" Then
-							If matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(2, i) = sParm1 _
-								And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(3, i) = sParm2 _
-								And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(7, i) <> "Y" _
-								And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(12, i) <> "Y" Then 'ignore inactive tran_cd and allow Credit balancing, payment, and transfer transaction types in patient selection
+							If matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(2, i) = sParm1 _
+								And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(3, i) = sParm2 _
+								And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(7, i) <> "Y" _
+								And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(12, i) <> "Y" Then 'ignore inactive tran_cd and allow Credit balancing, payment, and transfer transaction types in patient selection
 								iRow = iRow + 1
-								asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(1, i)
-								asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(4, i)
+								asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(1, i)
+								asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(4, i)
 							End If
 						Else
-							If matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(2, i) = sParm1 _
-								And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(3, i) = sParm2 _
-								And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(7, i) <> "Y" Then    'ignore inactive tran_cd
+							If matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(2, i) = sParm1 _
+								And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(3, i) = sParm2 _
+								And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(7, i) <> "Y" Then    'ignore inactive tran_cd
 								iRow = iRow + 1
-								asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(1, i)
-								asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(4, i)
+								asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(1, i)
+								asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(4, i)
 							End If
 						End If
 					Next i
@@ -448,18 +448,18 @@ Partial Public Class MITAREXApp
 					iColumns = 8
 					ReDim asCacheData(iColumns, iTableRows)
 					For i = 1 To iTableRows
-						If matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(2, i) = sParm1 _
-							And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(3, i) = sParm2 _
-							And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(7, i) <> "Y" Then 'ignore inactive tran_cd
+						If matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(2, i) = sParm1 _
+							And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(3, i) = sParm2 _
+							And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(7, i) <> "Y" Then 'ignore inactive tran_cd
 							iRow = iRow + 1
-							asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(1, i)
-							asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(4, i)
-							asCacheData(3, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(5, i)
-							asCacheData(4, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(6, i)
-							asCacheData(5, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(8, i)
-							asCacheData(6, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(12, i)
-							asCacheData(7, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(10, i)
-							asCacheData(8, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(15, i)
+							asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(1, i)
+							asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(4, i)
+							asCacheData(3, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(5, i)
+							asCacheData(4, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(6, i)
+							asCacheData(5, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(8, i)
+							asCacheData(6, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(12, i)
+							asCacheData(7, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(10, i)
+							asCacheData(8, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(15, i)
 						End If
 					Next i
 
@@ -470,25 +470,25 @@ Partial Public Class MITAREXApp
 					For i = 1 To iTableRows
 						' Raw column 2 must differ from sParm1 here, so sParm1 names the type to
 						' leave out rather than the type to keep.
-						If matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(2, i) <> sParm1 _
-							And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(3, i) = sParm2 _
-							And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(7, i) <> "Y" _
+						If matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(2, i) <> sParm1 _
+							And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(3, i) = sParm2 _
+							And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(7, i) <> "Y" _
 						Then 'bug 1938 ;1761 bug 1948
 							iRow = iRow + 1
-							asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(1, i)
-							asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(4, i)
-							asCacheData(3, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(2, i)
-							asCacheData(4, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(5, i)
-							asCacheData(5, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(6, i)
-							asCacheData(6, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(8, i)
-							asCacheData(7, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(9, i)
-							asCacheData(8, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(10, i)
-							asCacheData(9, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(11, i)
-							asCacheData(10, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(12, i)
-							asCacheData(11, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(10, i)
-							asCacheData(12, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(13, i)
-							asCacheData(13, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(14, i)
-							asCacheData(14, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(15, i)
+							asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(1, i)
+							asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(4, i)
+							asCacheData(3, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(2, i)
+							asCacheData(4, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(5, i)
+							asCacheData(5, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(6, i)
+							asCacheData(6, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(8, i)
+							asCacheData(7, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(9, i)
+							asCacheData(8, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(10, i)
+							asCacheData(9, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(11, i)
+							asCacheData(10, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(12, i)
+							asCacheData(11, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(10, i)
+							asCacheData(12, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(13, i)
+							asCacheData(13, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(14, i)
+							asCacheData(14, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(15, i)
 						End If
 					Next i
 
@@ -497,13 +497,13 @@ Partial Public Class MITAREXApp
 					iColumns = 3
 					ReDim asCacheData(iColumns, iTableRows)
 					For i = 1 To iTableRows
-						If matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(2, i) <> sParm1 _
-								 And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(3, i) = sParm2 _
-								 And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(7, i) <> "Y" Then 'ignore inactive tran_cd
+						If matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(2, i) <> sParm1 _
+								 And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(3, i) = sParm2 _
+								 And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(7, i) <> "Y" Then 'ignore inactive tran_cd
 							iRow = iRow + 1
-							asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(1, i)
-							asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(4, i)
-							asCacheData(3, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(2, i)
+							asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(1, i)
+							asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(4, i)
+							asCacheData(3, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(2, i)
 						End If
 					Next i
 
@@ -514,13 +514,13 @@ Partial Public Class MITAREXApp
 					iColumns = 2
 					ReDim asCacheData(iColumns, iTableRows)
 					For i = 1 To iTableRows
-						If matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(2, i) = sParm1 _
-								 And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(3, i) = sParm2 _
-								 And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(7, i) <> "Y" _
-								 And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(8, i) = sParm3 Then 'bug 1259;ignore inactive tran_cd
+						If matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(2, i) = sParm1 _
+								 And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(3, i) = sParm2 _
+								 And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(7, i) <> "Y" _
+								 And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(8, i) = sParm3 Then 'bug 1259;ignore inactive tran_cd
 							iRow = iRow + 1
-							asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(1, i)
-							asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(4, i)
+							asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(1, i)
+							asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(4, i)
 						End If
 					Next i
 
@@ -535,29 +535,29 @@ Partial Public Class MITAREXApp
 						' so the default sParm3 = "" takes the Else branch.
 						If sParm3 <> vbNullString Then
 							If sParm3 <> vbNullString Then
-								If matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(3, i) = sParm1 _
-							  And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(5, i) = sParm2 _
-							  And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(6, i) = sParm3 _
-							  And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(7, i) <> "Y" Then   'ignore inactive tran_cd
+								If matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(3, i) = sParm1 _
+							  And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(5, i) = sParm2 _
+							  And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(6, i) = sParm3 _
+							  And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(7, i) <> "Y" Then   'ignore inactive tran_cd
 									iRow = iRow + 1
-									asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(1, i)
-									asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(4, i)
-									asCacheData(3, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(5, i)
-									asCacheData(4, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(6, i)
-									asCacheData(5, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(8, i)
+									asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(1, i)
+									asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(4, i)
+									asCacheData(3, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(5, i)
+									asCacheData(4, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(6, i)
+									asCacheData(5, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(8, i)
 								End If
 							End If
 						Else
 							' Without sParm3, column 6 is neither matched nor copied. Only four
 							' columns are filled and column 5 of each row stays Nothing.
-							If matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(3, i) = sParm1 _
-					And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(5, i) = sParm2 _
-					And matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(7, i) <> "Y" Then    'ignore inactive tran_cd
+							If matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(3, i) = sParm1 _
+					And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(5, i) = sParm2 _
+					And matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(7, i) <> "Y" Then    'ignore inactive tran_cd
 								iRow = iRow + 1
-								asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(1, i)
-								asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(4, i)
-								asCacheData(3, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(5, i)
-								asCacheData(4, iRow) = matCache(PrefCacheID.mmCacheIDTranCodeMstr).asRaw(8, i)
+								asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(1, i)
+								asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(4, i)
+								asCacheData(3, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(5, i)
+								asCacheData(4, iRow) = matCache(CacheNameEnum.ngCacheNameTranCodeMstr).asRaw(8, i)
 							End If
 						End If
 					Next i
@@ -588,27 +588,27 @@ Partial Public Class MITAREXApp
 		' its own row count.
 		Select Case eCacheMode
 			Case CacheMode.mmCacheModeAttendingProviders0 'list of alpha presorted attending providers
-				iTableRows = matCache(PrefCacheID.mmCacheIDAttendingProviders).iLastRows
+				iTableRows = matCache(CacheNameEnum.ngCacheNameRenderingProviders).iLastRows
 				If iTableRows > 0 Then
 					iColumns = 2
 					ReDim asCacheData(iColumns, iTableRows)
 					For i = 1 To iTableRows
 						iRow = iRow + 1
-						asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDAttendingProviders).asRaw(1, i)
-						asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDAttendingProviders).asRaw(2, i)
+						asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameRenderingProviders).asRaw(1, i)
+						asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameRenderingProviders).asRaw(2, i)
 					Next i
 				End If
 
 			' Sized for three columns, but only columns 1 and 2 are written here.
 			Case CacheMode.mmCacheModeAttendingProviders1 'list of alpha presorted attending providers
-				iTableRows = matCache(PrefCacheID.mmCacheIDAttendingProviders1).iLastRows
+				iTableRows = matCache(CacheNameEnum.ngCacheNameRenderingProviders1).iLastRows
 				If iTableRows > 0 Then
 					iColumns = 3
 					ReDim asCacheData(iColumns, iTableRows)
 					For i = 1 To iTableRows
 						iRow = iRow + 1
-						asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDAttendingProviders1).asRaw(1, i)
-						asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDAttendingProviders1).asRaw(2, i)
+						asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameRenderingProviders1).asRaw(1, i)
+						asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameRenderingProviders1).asRaw(2, i)
 					Next i
 				End If
 
@@ -628,7 +628,7 @@ Partial Public Class MITAREXApp
 		Dim iTableRows As Short
 		Dim iRow As Short
 
-		iTableRows = matCache(PrefCacheID.mmCacheIDLocations).iLastRows
+		iTableRows = matCache(CacheNameEnum.ngCacheNameLocations).iLastRows
 		iRow = 0
 		If iTableRows > 0 Then
 			' Only mmCacheModeLocations0 is handled; any other mode returns the empty (0, 0)
@@ -639,9 +639,9 @@ Partial Public Class MITAREXApp
 					ReDim asCacheData(iColumns, iTableRows)
 					For i = 1 To iTableRows
 						iRow = iRow + 1
-						asCacheData(1, iRow) = matCache(PrefCacheID.mmCacheIDLocations).asRaw(1, i)
-						asCacheData(2, iRow) = matCache(PrefCacheID.mmCacheIDLocations).asRaw(2, i)
-						asCacheData(3, iRow) = matCache(PrefCacheID.mmCacheIDLocations).asRaw(3, i)
+						asCacheData(1, iRow) = matCache(CacheNameEnum.ngCacheNameLocations).asRaw(1, i)
+						asCacheData(2, iRow) = matCache(CacheNameEnum.ngCacheNameLocations).asRaw(2, i)
+						asCacheData(3, iRow) = matCache(CacheNameEnum.ngCacheNameLocations).asRaw(3, i)
 					Next i
 			End Select
 		End If
