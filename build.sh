@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Builds every project of Enterprise.sln (net48) and runs every test assembly under Mono with the xunit console
-# runner. Ends with one line "N passed, N failed"; exits non-zero when the build or a test fails.
+# runner, each under its own Xvfb screen. Ends with one line "N passed, N failed"; exits non-zero when the build or a test fails.
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
@@ -9,11 +9,13 @@ packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //'
 runner="${packages%/}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 rm -rf TestResults && mkdir -p TestResults
 status=0
+# Each test assembly gets a screen of its own (the WinForms tests need one).
+xr=""; command -v xvfb-run >/dev/null && xr="xvfb-run -a"
 for proj in $(dotnet sln Enterprise.sln list | grep '^tests/' | tr '\\' '/'); do
   name=$(sed -n 's:.*<AssemblyName>\(.*\)</AssemblyName>.*:\1:p' "$proj")
   [ -n "$name" ] || name=$(basename "$proj" | sed 's/\.[cv][sb]proj$//')
   dll="$(dirname "$proj")/bin/Release/net48/$name.dll"
-  timeout 900 mono "$runner" "$dll" -noshadow -nologo -parallel none -xml "TestResults/$name.xml" || status=1
+  timeout 900 $xr mono "$runner" "$dll" -noshadow -nologo -parallel none -xml "TestResults/$name.xml" || status=1
 done
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET

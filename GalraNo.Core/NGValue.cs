@@ -170,27 +170,28 @@ namespace GalraNo.Core
             return GetBooleanSafe();
         }
 
-        public Guid GetGuid()
+        /// <summary>A database uniqueidentifier as its text (callers do new Guid(...) or compare text).</summary>
+        public string GetGuid()
+        {
+            return GetSysGuid().ToString();
+        }
+
+        /// <summary>A database uniqueidentifier as a Guid.</summary>
+        public Guid GetSysGuid()
         {
             if (IsNull)
                 throw new FormatException("The value is null.");
             return Value is Guid ? (Guid)Value : new Guid(Value.ToString().Trim());
         }
 
-        /// <summary>A database uniqueidentifier as a Guid.</summary>
-        public Guid GetSysGuid()
-        {
-            return GetGuid();
-        }
-
         public Guid GetSysGuidSafe()
         {
-            return IsGUID ? GetGuid() : Guid.Empty;
+            return IsGUID ? GetSysGuid() : Guid.Empty;
         }
 
         public Guid? GetNullableSysGuidSafe()
         {
-            return IsGUID ? GetGuid() : (Guid?)null;
+            return IsGUID ? GetSysGuid() : (Guid?)null;
         }
 
         /// <summary>

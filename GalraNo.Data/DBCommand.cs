@@ -39,10 +39,52 @@ namespace GalraNo.Data
             m_Command = command;
         }
 
-        /// <summary>The provider's own command.</summary>
+        /// <summary>
+        /// On ODBC, the parameter names in the order of the text's positional markers (set by
+        /// DBDriver.CreateCommand); the parameters added by name are put in that order before the command runs.
+        /// </summary>
+        internal List<string> MarkerNames;
+
+        /// <summary>The provider's own command (its parameters in marker order).</summary>
         public IDbCommand Command
         {
-            get { return m_Command; }
+            get { ArrangeMarkers(); return m_Command; }
+        }
+
+        private void ArrangeMarkers()
+        {
+            if (MarkerNames == null || m_Command == null)
+                return;
+            var byName = new Dictionary<string, IDataParameter>(StringComparer.OrdinalIgnoreCase);
+            foreach (IDataParameter p in m_Command.Parameters)
+                if (!byName.ContainsKey(p.ParameterName))
+                    byName[p.ParameterName] = p;
+            bool inOrder = m_Command.Parameters.Count == MarkerNames.Count;
+            for (int i = 0; i < MarkerNames.Count; i++)
+            {
+                if (!byName.ContainsKey(MarkerNames[i]))
+                    return;
+                inOrder = inOrder && string.Equals(((IDataParameter)m_Command.Parameters[i]).ParameterName, MarkerNames[i], StringComparison.OrdinalIgnoreCase);
+            }
+            if (inOrder)
+                return;
+            var used = new HashSet<IDataParameter>();
+            m_Command.Parameters.Clear();
+            foreach (string name in MarkerNames)
+            {
+                IDataParameter p = byName[name];
+                if (!used.Add(p))
+                {
+                    // A marker used twice needs a parameter of its own.
+                    IDbDataParameter copy = m_Command.CreateParameter();
+                    copy.ParameterName = p.ParameterName;
+                    copy.DbType = p.DbType;
+                    copy.Direction = p.Direction;
+                    copy.Value = p.Value;
+                    p = copy;
+                }
+                m_Command.Parameters.Add(p);
+            }
         }
 
         public string CommandText
@@ -211,6 +253,7 @@ namespace GalraNo.Data
 
         internal T Run<T>(Func<T> action)
         {
+            ArrangeMarkers();
             try
             {
                 T result = action();

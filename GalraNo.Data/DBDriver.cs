@@ -49,6 +49,14 @@ namespace GalraNo.Data
             cmd.Transaction = transaction;
             if (parameterNames != null && parameterNames.Length > 0)
             {
+                // ODBC markers are positional: the parameters, added in the order of the names, are bound in the
+                // order their {n} appear in the text.
+                if (ProviderFactory.IsOdbc(DBDriverType))
+                {
+                    cmd.MarkerNames = new System.Collections.Generic.List<string>();
+                    foreach (System.Text.RegularExpressions.Match m in System.Text.RegularExpressions.Regex.Matches(commandText, @"\{(\d+)\}"))
+                        cmd.MarkerNames.Add(parameterNames[int.Parse(m.Groups[1].Value)]);
+                }
                 var marks = new object[parameterNames.Length];
                 for (int i = 0; i < marks.Length; i++)
                     marks[i] = ProviderFactory.ParameterMarker(DBDriverType, parameterNames[i]);

@@ -297,6 +297,10 @@ namespace GalraNo.Data
 
         public void RollbackSmartTransaction()
         {
+            // Callers roll back in their error handlers also when the failure came before the
+            // transaction began (050 InclExcL.AddPatientToInclList): then there is nothing to undo.
+            if (m_Transaction == null)
+                return;
             EndTransaction(false);
         }
 

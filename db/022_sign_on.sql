@@ -68,6 +68,6 @@ CREATE TABLE IF NOT EXISTS person (
     person_id        varchar(36)  NOT NULL PRIMARY KEY,
     enterprise_id    varchar(5)   NOT NULL,
     practice_id      varchar(4)   NOT NULL,
-    person_nbr       integer      NOT NULL,
+    person_nbr       char(12)     NOT NULL,
     other_id_number  varchar(30)
 );

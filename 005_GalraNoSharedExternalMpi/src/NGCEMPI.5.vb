@@ -13,8 +13,10 @@ Partial Public Class NGCEMPI
     ''' Jagged array: each result entry holds its own array of race values, and masReturnRaceID
     ''' matches it entry by entry.
     ''' </summary>
+#If False Then ' A repeat of the declarations in NGCEMPI.vb, which are built.
     Private masReturnRace()() As String
     Private masReturnRaceID()() As String
+#End If
 
     'Registration Device Types
 

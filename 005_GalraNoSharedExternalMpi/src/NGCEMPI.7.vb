@@ -11,8 +11,10 @@ Partial Public Class NGCEMPI
 	''' Jagged arrays that hold, for each patient slot, the list of that patient's race descriptions
 	''' and race codes.
 	''' </summary>
+#If False Then ' A repeat of the declarations in NGCEMPI.vb, which are built.
 	Private masReturnRace()() As String
 	Private masReturnRaceID()() As String
+#End If
 
 
 	''' <summary>

@@ -11,10 +11,12 @@ Imports GalraNo.Epm.Components.App
 
 
 Partial Public Class NGCEMPI
+#If False Then ' A repeat of the enum in NGCEMPI.vb, which is built.
     Public Enum ngMPIMode
         ngMPIModeGalraNoOnly
         ngMPIModeExternal
     End Enum
+#End If
 
     Public Enum ngMPIConnectionStatus
         ngMPIConnectionStatusConnected

@@ -15,6 +15,10 @@ Public Enum TaskSourceType
     ngTaskSourceUser = 8
     ngTaskSourceApptRequest = 9
     ngTaskSourceTranAppr = 10
+    ' Another version's names (211 TaskAction): the account, and a third-party source that no
+    ' code maps to.
+    mmSTypeAcct = ngTaskSourceAccount
+    mmSType3rdPty = 11
 End Enum
 
 Public Enum TaskColumns

@@ -289,6 +289,10 @@ Public Enum SourceApplication
 	ngSourceScanChargeImport = 7
 	ngSourceDashboard = 8
 	ngSourceEDR = 9
+	' Another version's names (211 TaskAction): the practice-management application itself, and the
+	' home-health application.
+	MM = ngSourceEPM
+	HHA = 10
 End Enum
 
 ''' <summary>

@@ -9,7 +9,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 	/// <summary>
 	/// Provides access to the user preferences.
 	/// </summary>
-	internal sealed class UserPreferences
+	internal sealed partial class UserPreferences
 	{
 		// Enumeration LabMatchOption is used to determine how tank works in LabMatch
 		public enum LabMatchOption

@@ -256,6 +256,16 @@ Public Enum TransTypeFormat
     eDateString = mmFormatText
     Num = mmFormatInt
     Currency = mmFormatMoney
+    ' Another version's names (211 TaskAction): text as it is; text that is NULL when blank (HDBC and
+    ' FmtPstring clear a column); whole numbers.
+    None = mmFormatText
+    ForceText = mmFormatText
+    FC_CHAR = mmFormatText
+    FC_VARCHAR = mmFormatText
+    NullIfEmpty = mmFormatBlanktoNullComposite
+    HDBC = mmFormatBlanktoNullComposite
+    FmtPstring = mmFormatBlanktoNullComposite
+    FC_INTEGER = mmFormatInt
 End Enum
 
 'Sets the type of signature format that is to be used.

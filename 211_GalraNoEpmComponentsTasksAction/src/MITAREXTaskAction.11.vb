@@ -32,7 +32,7 @@ Partial Public Class MITAREXTaskAction
         sAccts = Nothing
         With grsAcct
             .Init()
-            .Trans = TransType.Select
+            .Trans = "Select"
             .Table = "accounts a"
             .Columns = "acct_id, a.guar_id, a.guar_type, acct_nbr"
             ' The practice ID and every account ID go into the SQL as quoted string literals,
@@ -52,9 +52,10 @@ Partial Public Class MITAREXTaskAction
                 sGuarID = Trim(sAccts(2, i))
                 sGuarType = Trim(sAccts(3, i))
 
-                ' Column 4, acct_nbr, is passed as the last argument. The return value does
+                ' Column 4, acct_nbr, is passed as the last argument. The outcome (mbTaskUpdateSuccess) does
                 ' not end the loop, so every loaded account is processed.
-                bAccountSucceeded = ProcessTaskAction(sAcctID, sGuarID, sGuarType, TaskActions.mmCollectionLetterPrinted, , , , , , , , , Trim(sAccts(4, i)))
+                ProcessTaskAction(sAcctID, sGuarID, sGuarType, TaskActions.mmCollectionLetterPrinted, , , , , , , , , Trim(sAccts(4, i)))
+                bAccountSucceeded = mbTaskUpdateSuccess
             Next i
         End If
 

@@ -157,7 +157,7 @@ Partial Public Class MITAREXTaskAction
                         ' Exception Note for Checkup Template: No MRI".
                         .Vars(1) = "Template Exception Note for " & Trim(xaApptTemplate(1, 1)) & " Template: " & Trim(xaApptTemplate(2, 1))
                     End With
-                    x_RetVal = gcMisc.Process(gcODBC.DBTransSingle(, xasql))
+                    x_RetVal = gcMisc.Process(gcODBC.DBTransSingle(Nothing, xasql))
                 End If
             End If
         End If

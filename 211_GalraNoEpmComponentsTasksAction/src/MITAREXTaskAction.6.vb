@@ -318,7 +318,7 @@ Partial Public Class MITAREXTaskAction
                     ' for that task in the practice gets force_resubmit_ind 'Y'.
                     .Where = "where practice_id = '" & gcMisc.PracticeID & "' and task_id = '" & Replace(sApprovalTaskId, "'", "''") & "'"
                     ' Var 1 binds to the single column named in VarColumns.
-                    .set_Vars(1, "Y")
+                    .Vars(1) = "Y"
                     .GenSQL = 0
                 End With
 

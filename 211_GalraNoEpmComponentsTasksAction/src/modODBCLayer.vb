@@ -88,7 +88,7 @@ Module modODBCLayer
 
             InitODBC = True
 
-            gcMisc.LoadZendeZaINICache()
+            gcMisc.LoadMicroMedINICache()
 
         Else
 

@@ -62,7 +62,7 @@ namespace GalraNo.Audit.Tests
             Assert.Equal("Medication Id: " + medicationId + "\nMedication Name: Aspirin", events[0]["details"].GetString());
 
             var trail = new SmartDataTable("SELECT location, field, old_value, new_value, description FROM audit_data_trail WHERE event_id = @event_id ORDER BY seq_no",
-                db, new SmartParam("@event_id", events[0]["event_id"].GetGuid()));
+                db, new SmartParam("@event_id", events[0]["event_id"].GetSysGuid()));
             Assert.Equal(2, trail.Count);
             Assert.Equal("uniq_id", trail[0]["field"].GetString());
             Assert.Equal(medicationId.ToString(), trail[0]["new_value"].GetString());

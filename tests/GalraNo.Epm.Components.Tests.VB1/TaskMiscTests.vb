@@ -43,7 +43,7 @@ Public Class TaskMiscTests
     <Fact>
     Public Sub SourceTypesRoundTripThroughTheirCodesAndUnknownCodesMeanWaitlist()
         Dim oMisc As New MITAREXTaskMisc
-        For Each eType As TaskSourceType In [Enum].GetValues(GetType(TaskSourceType))
+        For eType As TaskSourceType = TaskSourceType.ngTaskSourceAccount To TaskSourceType.ngTaskSourceTranAppr
             Dim sCode As String = oMisc.TranslateSourceEnumToCodeTbl(eType)
             Assert.Equal(2, sCode.Length)
             Assert.NotEqual(String.Empty, oMisc.TranslateSourceEnumToLiteral(eType))

@@ -82,15 +82,15 @@ namespace Galrano.Rosetta.ImmunizationService.Classes
 
             switch (ImmunizationManager.registrySettings.AgentTransportType)
             {
-                case GalraNo.Interfaces.ImmServiceAdmin.ConfigData.Configuration.TransportType.CDC_PA:
+                case GalraNo.Interfaces.ImmServiceAdmin.ConfigData.Configuration.TransportType.HTTP:
                     transport = new HTTPTransport(userID, password, url, string.Empty);
                     break;
 
-                case GalraNo.Interfaces.ImmServiceAdmin.ConfigData.Configuration.TransportType.NYC_SOAP:
+                case GalraNo.Interfaces.ImmServiceAdmin.ConfigData.Configuration.TransportType.Webservice:
                     transport = new WebServiceTransport(userID, password, url, ImmunizationManager.registrySettings.IdentityKey);
                     break;
 
-                case GalraNo.Interfaces.ImmServiceAdmin.ConfigData.Configuration.TransportType.CDS_Onestep:
+                case GalraNo.Interfaces.ImmServiceAdmin.ConfigData.Configuration.TransportType.Unknown:
                     transport = null;
                     break;
             }

@@ -6,7 +6,7 @@ namespace Galrano.Rosetta.ImmunizationService.Classes
     /// <summary>
     /// Summary description for Location.
     /// </summary>
-    public class Location
+    public class Location : GalraNo.EMR.Lab.Common.BusinessEntity.MasterEntity.Rosetta.ILocation
     {
         public Location()
         {

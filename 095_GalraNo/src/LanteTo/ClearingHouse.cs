@@ -9,7 +9,7 @@ namespace GalraNo.LanteTo
     /// Represents a EDI Clearing house
     ///</summary>
     [Serializable]
-    public class ClearingHouse : NextMD.NGWebObject
+    public class ClearingHouse : GaldaRel.NGWebObject
     {
         private string m_Description = string.Empty;
         private string m_TestUserID = string.Empty;

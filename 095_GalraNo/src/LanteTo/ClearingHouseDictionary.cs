@@ -7,7 +7,7 @@ namespace GalraNo.LanteTo
     /// Collection of ClearingHouse records loaded from RXH_CLEARINGHOUSES.
     /// </summary>
     [Serializable()]
-    public class ClearingHouseDictionary : GalraNo.NextMD.NGWebDictionary<ClearingHouse>
+    public class ClearingHouseDictionary : GalraNo.GaldaRel.NGWebDictionary<ClearingHouse>
     {
 
         private const string SQL_GET_ALL = "SELECT * FROM RXH_CLEARINGHOUSES";

@@ -13,7 +13,7 @@ namespace GalraNo.LanteTo
 	/// row, keyed by CLEARINGHOUSE_ID. Every field is a string and is saved exactly as held.
 	/// </summary>
 	[Serializable]
-	public class ERXInterchange : GalraNo.NextMD.NGWebObject
+	public class ERXInterchange : GalraNo.GaldaRel.NGWebObject
 	{
 		#region Fields
 		private string m_SenderId;
@@ -423,7 +423,7 @@ namespace GalraNo.LanteTo
 	}
 
 	[Serializable]
-	public class ERXInterchangeDictionary : GalraNo.NextMD.NGWebDictionary<ERXInterchange>
+	public class ERXInterchangeDictionary : GalraNo.GaldaRel.NGWebDictionary<ERXInterchange>
 	{
 		#region SQLs
 		/// <summary>
@@ -440,7 +440,7 @@ namespace GalraNo.LanteTo
 		#endregion
 	}
 	[Serializable]
-	public class ERXInterchangeCollection : GalraNo.NextMD.NGWebArrayList<ERXInterchange>
+	public class ERXInterchangeCollection : GalraNo.GaldaRel.NGWebArrayList<ERXInterchange>
 	{
 		#region SQLs
 		/// <summary>

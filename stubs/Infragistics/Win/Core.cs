@@ -20,7 +20,7 @@ namespace Infragistics.Win
     public enum HeaderStyle { Default, Standard, WindowsXPCommand, XPThemed }
     public enum EmbeddableElementDisplayStyle { Default, Standard, Office2007, VisualStudio2005, WindowsVista }
     public enum UIElementButtonStyle { Default, Button, Button3D, Flat, Borderless, Office2007ScrollbarButton }
-    public enum UIElementBorderStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised, InsetSoft, RaisedSoft, Rounded1, Rounded4 }
+    public enum UIElementBorderStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised, InsetSoft, RaisedSoft, Rounded1, Rounded4, Etched }
     public enum ButtonDisplayStyle { Always, OnMouseEnter, OnMouseEnterAndFocus, Never }
 
     [Flags]
@@ -84,6 +84,8 @@ namespace Infragistics.Win
         public HAlign TextHAlign { get; set; }
         public VAlign TextVAlign { get; set; }
         public string TextHAlignAsString { get => TextHAlign.ToString(); set => TextHAlign = (HAlign)Enum.Parse(typeof(HAlign), value, true); }
+        public string TextVAlignAsString { get => TextVAlign.ToString(); set => TextVAlign = (VAlign)Enum.Parse(typeof(VAlign), value, true); }
+        public Alpha ThemedElementAlpha { get; set; }
         public HAlign ImageHAlign { get; set; }
         public VAlign ImageVAlign { get; set; }
         public object Image { get; set; }
@@ -292,7 +294,7 @@ namespace Infragistics.Win
         public bool UseAppStyling { get; set; } = true;
         public DefaultableBoolean UseOsThemes { get; set; }
         public UIElementBorderStyle BorderStyle { get; set; }
-        public bool UseFlatMode { get; set; }
+        public DefaultableBoolean UseFlatMode { get; set; }
         public EmbeddableElementDisplayStyle DisplayStyle { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public EventManagerBase EventManager { get; } = new EventManagerBase();

@@ -34,6 +34,23 @@ namespace Infragistics.Win.UltraWinGrid
     public enum ChildRow { First, Last }
     public enum UltraComboStyle { DropDown, DropDownList }
     public enum SortIndicator { Default, None, Ascending, Descending, Disabled }
+    public enum AllowAddNew { Default, No, Yes, KeepRowsOnly, TemplateOnBottom, TemplateOnTop, FixedAddRowOnTop, FixedAddRowOnBottom }
+    public enum AllowColMoving { Default, NotAllowed, WithinBand, WithinGroup }
+    public enum AllowColSwapping { Default, NotAllowed, WithinBand, WithinGroup }
+    public enum RowSizing { Default, Fixed, Free, Sychronized, AutoFixed, AutoFree }
+    public enum RowSizingArea { Default, RowSelectorsOnly, RowBordersOnly, EntireRow }
+    public enum SupportDataErrorInfo { None, RowsOnly, CellsOnly, RowsAndCells }
+    public enum ColumnStyle { Default, Edit, EditButton, DropDown, DropDownList, DropDownValidate, DropDownCalendar, CheckBox }
+    public enum UltraGridAction { EnterEditMode, ExitEditMode, ToggleDropdown, CloseDropdown, NextCell, PrevCell, NextRow, PrevRow }
+
+    public class BeforeRowsDeletedEventArgs : System.ComponentModel.CancelEventArgs
+    {
+        public BeforeRowsDeletedEventArgs(UltraGridRow[] rows, bool displayPromptMsg) { Rows = rows; DisplayPromptMsg = displayPromptMsg; }
+        public UltraGridRow[] Rows { get; }
+        /// <summary>Whether the grid asks the user before it deletes the rows.</summary>
+        public bool DisplayPromptMsg { get; set; }
+    }
+    public delegate void BeforeRowsDeletedEventHandler(object sender, BeforeRowsDeletedEventArgs e);
 
     public class RowSelectedEventArgs : EventArgs
     {
@@ -91,6 +108,25 @@ namespace Infragistics.Win.UltraWinGrid
         public SelectType SelectTypeCell { get; set; }
         public AllowColSizing AllowColSizing { get; set; }
         public DefaultableBoolean CellMultiLine { get; set; }
+        public AllowAddNew AllowAddNew { get; set; }
+        public AllowColMoving AllowColMoving { get; set; }
+        public AllowColSwapping AllowColSwapping { get; set; }
+        public DefaultableBoolean AllowDelete { get; set; }
+        public DefaultableBoolean AllowUpdate { get; set; }
+        public RowSizing RowSizing { get; set; }
+        public RowSizingArea RowSizingArea { get; set; }
+        public SupportDataErrorInfo SupportDataErrorInfo { get; set; }
+        public Appearance AddRowAppearance { get; set; } = new Appearance();
+        public Appearance AddRowCellAppearance { get; set; } = new Appearance();
+        public Appearance CellButtonAppearance { get; set; } = new Appearance();
+        public Appearance DataErrorRowAppearance { get; set; } = new Appearance();
+        public Appearance DataErrorRowSelectorAppearance { get; set; } = new Appearance();
+        public Appearance EditCellAppearance { get; set; } = new Appearance();
+        public Appearance FixedHeaderAppearance { get; set; } = new Appearance();
+        public Appearance GroupByColumnAppearance { get; set; } = new Appearance();
+        public Appearance GroupByColumnHeaderAppearance { get; set; } = new Appearance();
+        public Appearance RowSelectorAppearance { get; set; } = new Appearance();
+        public Appearance SelectedCellAppearance { get; set; } = new Appearance();
     }
 
     public class GroupByBox
@@ -99,6 +135,16 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance BandLabelAppearance { get; set; } = new Appearance();
         public Appearance PromptAppearance { get; set; } = new Appearance();
         public UIElementBorderStyle BorderStyle { get; set; }
+        public bool Hidden { get; set; } = true;
+        public UIElementBorderStyle ButtonBorderStyle { get; set; }
+        public Color ButtonConnectorColor { get; set; }
+    }
+
+    /// <summary>The box of buttons that add a row to a band.</summary>
+    public class AddNewBox
+    {
+        public Appearance Appearance { get; set; } = new Appearance();
+        public Appearance ButtonAppearance { get; set; } = new Appearance();
         public bool Hidden { get; set; } = true;
     }
 
@@ -135,6 +181,11 @@ namespace Infragistics.Win.UltraWinGrid
         public int InterBandSpacing { get; set; }
         public Scrollbars Scrollbars { get; set; }
         public RowConnectorStyle RowConnectorStyle { get; set; }
+        public AddNewBox AddNewBox { get; } = new AddNewBox();
+        public UIElementBorderStyle BorderStyleCaption { get; set; }
+        public Appearance CaptionAppearance { get; set; } = new Appearance();
+        /// <summary>Bands laid out at design time; the grid's bands come from its data.</summary>
+        public List<UltraGridBand> BandsSerializer { get; } = new List<UltraGridBand>();
 
         /// <summary>Widens each visible column of every band to its widest header or cell text.</summary>
         public void PerformAutoResizeColumns(bool sizeHiddenColumns, PerformAutoSizeType type)
@@ -201,9 +252,19 @@ namespace Infragistics.Win.UltraWinGrid
             Band = band; Key = key; DataType = dataType ?? typeof(object); IsBound = bound;
             Header = new ColumnHeader(this) { Caption = key };
         }
-        public UltraGridBand Band { get; }
+        /// <summary>A column laid out at design time, before it belongs to a band.</summary>
+        public UltraGridColumn(string key) : this(null, key, null, false) { }
+        public UltraGridColumn(string key, int visiblePosition) : this(null, key, null, false) { Header.VisiblePosition = visiblePosition; }
+        public UltraGridBand Band { get; internal set; }
         public string Key { get; }
         public Type DataType { get; set; }
+        public RowLayoutColumnInfo RowLayoutColumnInfo { get; } = new RowLayoutColumnInfo();
+        public ColumnStyle Style { get; set; }
+        public EmbeddableEditorBase Editor { get; set; }
+        public ValueList ValueList { get; set; }
+        public string MaskInput { get; set; }
+        public DefaultableBoolean AutoSizeEdit { get; set; }
+        public DefaultableBoolean AllowGroupBy { get; set; }
         public bool IsBound { get; }
         public int Index => Band.Columns.IndexOf(this);
         public ColumnHeader Header { get; }
@@ -245,6 +306,12 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Exists(string key) => List.Any(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase));
         public int IndexOf(UltraGridColumn column) => List.IndexOf(column);
         public UltraGridColumn Add(string key) { var c = new UltraGridColumn(band, key, typeof(object), false); List.Add(c); return c; }
+        /// <summary>Design-time columns (UltraGridColumn), added unbound unless the band already has them.</summary>
+        public void AddRange(object[] columns)
+        {
+            foreach (UltraGridColumn c in columns)
+                if (!Exists(c.Key)) { c.Band = band; List.Add(c); }
+        }
         public void ClearUnbound() { List.RemoveAll(c => !c.IsBound); }
         public IEnumerator<UltraGridColumn> GetEnumerator() => List.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
@@ -257,6 +324,8 @@ namespace Infragistics.Win.UltraWinGrid
         internal SortedColumnsCollection(UltraGridBand band) { this.band = band; }
         public int Count => List.Count;
         public UltraGridColumn this[int index] => List[index];
+        /// <summary>Sorts on the column of that key; a group-by column is sorted on (the stand-in draws no group rows).</summary>
+        public int Add(string key, bool descending, bool groupBy) => Add(band.Columns[key], descending);
         public int Add(UltraGridColumn column, bool descending)
         {
             column.SortIndicator = descending ? SortIndicator.Descending : SortIndicator.Ascending;
@@ -287,6 +356,15 @@ namespace Infragistics.Win.UltraWinGrid
             SortedColumns = new SortedColumnsCollection(this);
         }
 
+        /// <summary>A band laid out at design time (key, parent band index or -1); the grid's bands come from its data.</summary>
+        public UltraGridBand(string key, int parentIndex)
+        {
+            DesignKey = key;
+            Columns = new ColumnsCollection(this);
+            SortedColumns = new SortedColumnsCollection(this);
+        }
+        internal string DesignKey { get; }
+        public bool UseRowLayout { get; set; }
         public UltraGridLayout Layout { get; }
         public UltraGridBand ParentBand { get; }
         public string Key => Binding?.Key ?? "";
@@ -538,6 +616,13 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Delete() => Delete(true);
         public bool Delete(bool displayPrompt)
         {
+            if (grid is UltraGrid ug)
+            {
+                var e = new BeforeRowsDeletedEventArgs(new[] { this }, displayPrompt);
+                ug.OnBeforeRowsDeleted(e);
+                if (e.Cancel) return false;
+                displayPrompt = e.DisplayPromptMsg;
+            }
             if (displayPrompt && MessageBox.Show("Delete the selected row?", "Delete Row", MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes) return false;
             Band.Binding.Remove(ListObject, ParentRow?.ListObject);
             grid.DataChanged();
@@ -621,6 +706,7 @@ namespace Infragistics.Win.UltraWinGrid
                 if (Column.IsBound) Row.Band.Binding.SetValue(Row.ListObject, Column.Key, value);
                 else unboundValue = value;
                 Row.Grid.Invalidate();
+                (Row.Grid as UltraGrid)?.OnAfterCellUpdate(this);
             }
         }
 
@@ -638,6 +724,8 @@ namespace Infragistics.Win.UltraWinGrid
 
         public bool Selected { get; set; }
         public bool Activate() { Row.Grid.ActivateCell(this); return true; }
+        /// <summary>Typing over the selection: the stand-in has no text selection in a cell, so the text is appended.</summary>
+        public string SelText { get => string.Empty; set => Value = Text + value; }
     }
 
     public class SelectedRowsCollection : IEnumerable
@@ -1022,6 +1110,22 @@ namespace Infragistics.Win.UltraWinGrid
         public event EventHandler AfterCellActivate;
         public event AfterSelectChangeEventHandler AfterSelectChange;
         public event CellEventHandler CellChange;
+        public event CellEventHandler AfterCellUpdate;
+        public event BeforeRowsDeletedEventHandler BeforeRowsDeleted;
+        public LayoutsCollection Layouts { get; } = new LayoutsCollection();
+        internal void OnAfterCellUpdate(UltraGridCell cell) => AfterCellUpdate?.Invoke(this, new CellEventArgs(cell));
+        internal void OnBeforeRowsDeleted(BeforeRowsDeletedEventArgs e) => BeforeRowsDeleted?.Invoke(this, e);
+
+        /// <summary>Edit mode and drop-downs: the active cell is the one being edited; there is no drop-down to toggle.</summary>
+        public bool PerformAction(UltraGridAction action)
+        {
+            switch (action)
+            {
+                case UltraGridAction.EnterEditMode: return ActiveCell != null;
+                case UltraGridAction.ExitEditMode: return true;
+                default: return false;
+            }
+        }
         public event CellEventHandler ClickCellButton;
 
         public RowScrollRegion ActiveRowScrollRegion => new RowScrollRegion(this);
@@ -1149,4 +1253,28 @@ namespace Infragistics.Win.UltraWinGrid
             else if (e.KeyCode == Keys.Up) { ActiveRow = shown[Math.Max(0, i - 1)]; e.Handled = true; }
         }
     }
+}
+
+namespace Infragistics.Win.UltraWinGrid
+{
+    /// <summary>Where a column sits when its band uses a row layout.</summary>
+    public class RowLayoutColumnInfo
+    {
+        public int OriginX { get; set; }
+        public int OriginY { get; set; }
+        public int SpanX { get; set; } = 2;
+        public int SpanY { get; set; } = 2;
+        public System.Drawing.Size PreferredCellSize { get; set; }
+        public System.Drawing.Size PreferredLabelSize { get; set; }
+    }
+
+    /// <summary>A row that heads the rows of one value of a grouped-by column.</summary>
+    public class UltraGridGroupByRow : UltraGridRow
+    {
+        internal UltraGridGroupByRow(UltraGridBase grid, UltraGridBand band, UltraGridRow parent) : base(grid, band, parent) { }
+        public object Value { get; internal set; }
+    }
+
+    /// <summary>Saved layouts of a grid.</summary>
+    public class LayoutsCollection : System.Collections.Generic.List<UltraGridLayout> { }
 }

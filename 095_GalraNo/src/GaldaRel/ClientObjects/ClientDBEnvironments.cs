@@ -5,7 +5,7 @@ using GalraNo.Core.ExceptionHandling;
 using GalraNo.GaldaRel.Data;
 using GalraNo.GaldaRel.Transport;
 using GalraNo.Data;
-using GalraNo.Data.DBCommand;
+using static GalraNo.Data.DBCommand;
 using GalraNo.GaldaRel.Core;
 using GalraNo.GaldaRel.Contracts;
 using GalraNo.GaldaRel.Core.Utilities;

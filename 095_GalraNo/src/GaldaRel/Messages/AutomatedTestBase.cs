@@ -437,7 +437,7 @@ namespace GalraNo.GaldaRel.Messages
         /// Unlike the simulate methods, this also passes the portal server flag and the client
         /// config's log target, so ClientConfig must be set.
         /// </summary>
-        protected GalraNo.GaldaRel.Data.ClientDatabaseConnection GetClientDBConnection()
+        protected GalraNo.NextMD.Data.ClientDatabaseConnection GetClientDBConnection()
         {
             return new ClientDatabaseConnection(ClientDSN, (ClientDSN).IsPortalServerDB, m_ClientConfig.LogTargetName);
         }
@@ -445,7 +445,7 @@ namespace GalraNo.GaldaRel.Messages
         /// <summary>
         /// Uses the server config's log target, so ServerConfig must be set before calling.
         /// </summary>
-        protected GalraNo.GaldaRel.Data.ClientDatabaseConnection GetServerDBConnection()
+        protected GalraNo.NextMD.Data.ClientDatabaseConnection GetServerDBConnection()
         {
             return new ClientDatabaseConnection(ServerDSN, (ServerDSN).IsPortalServerDB, m_ServerConfig.LogTargetName);
         }

@@ -296,7 +296,7 @@ namespace GalraNo.GaldaRel.Messages
         /// <summary>
         /// Save Settings To Repository
         /// </summary>
-        public override bool Save(ref GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        public override bool Save(ref GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             // Settings are saved in three steps. The base class saves first, outside this
             // transaction. This class's keys are then written in one transactional block. Finally
@@ -700,7 +700,7 @@ namespace GalraNo.GaldaRel.Messages
         /// <summary>
         /// Save Settings To Repository
         /// </summary>
-        public override bool Save(ref GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        public override bool Save(ref GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             // The base class saves first, outside the transaction. The server keys listed below
             // are then written in one block, and that block completes only if every write

@@ -595,7 +595,7 @@ namespace GalraNo.NextMD.Messages
             return (iMessageProcessor)obj;
         }
 
-        public iMessageProcessor CreateObject(ref iQueueProcessorConfig cfg, ref GalraNo.NextMD.Contracts.QueuedMessage msg, bool isPartOfBulkMessage)
+        public iMessageProcessor CreateObject(ref iQueueProcessorConfig cfg, ref GalraNo.GaldaRel.Contracts.QueuedMessage msg, bool isPartOfBulkMessage)
         {
             PluginAssemblyInfo p = Plugins[msg.Site.ClientVersion];
             ConstructorInfo ci = p.ClassConstructor;
@@ -608,7 +608,7 @@ namespace GalraNo.NextMD.Messages
             return (iMessageProcessor)obj;
         }
 
-        public iMessageProcessor CreateObject<TQueueProcessorConfig>(ref TQueueProcessorConfig cfg, ref GalraNo.NextMD.Contracts.QueuedMessage msg, bool isPartOfBulkMessage)
+        public iMessageProcessor CreateObject<TQueueProcessorConfig>(ref TQueueProcessorConfig cfg, ref GalraNo.GaldaRel.Contracts.QueuedMessage msg, bool isPartOfBulkMessage)
         {
             PluginAssemblyInfo p = Plugins[msg.Site.ClientVersion];
             ConstructorInfo ci = p.ClassConstructor;

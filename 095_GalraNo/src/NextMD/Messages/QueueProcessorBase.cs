@@ -869,7 +869,7 @@ namespace GalraNo.NextMD.Messages
         /// Stores m_LastRunTime with current-culture ToString, the same format that
         /// FetchLastRunTime and the LastPollTime setter parse back.
         /// </summary>
-        protected virtual bool SaveLastRunTime(ClientDatabaseConnection DBConn, GalraNo.NextMD.NGWebObject currentUser)
+        protected virtual bool SaveLastRunTime(ClientDatabaseConnection DBConn, GalraNo.GaldaRel.NGWebObject currentUser)
         {
             bool flag = true;
             try

@@ -15,7 +15,7 @@ namespace GalraNo.NextMD.Remoting
     /// </summary>
     internal class NextMDConsumer : GalraNo.Core.Logging.LogEvents
     {
-        private GalraNo.NextMD.Remoting.NextMDMessageQueue _queue;
+        private NextMDMessageQueue _queue;
         private NextMDSyncEvents _syncEvents;
         private Hashtable _Ouputs;
         private List<String> _Keys;

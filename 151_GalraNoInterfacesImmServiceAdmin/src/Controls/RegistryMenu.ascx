@@ -1,0 +1,2 @@
+<%@ Control Language="C#" Inherits="GalraNo.Interfaces.ImmServiceAdmin.Controls.RegistryMenu" %>
+<asp:Menu ID="regMenu" runat="server" Orientation="Horizontal" />

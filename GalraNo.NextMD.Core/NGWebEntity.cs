@@ -1,0 +1,27 @@
+using System;
+
+namespace GalraNo.NextMD.Core
+{
+    /// <summary>
+    /// The identity of a portal object (user, document, profile...) as the managers and sessions pass it
+    /// around: its id and display name.
+    /// </summary>
+    [Serializable]
+    public class NGWebEntity
+    {
+        public NGWebEntity()
+        {
+            Id = string.Empty;
+            Name = string.Empty;
+        }
+
+        public virtual string Id { get; set; }
+
+        public virtual string Name { get; set; }
+
+        public override string ToString()
+        {
+            return Name;
+        }
+    }
+}

@@ -1,0 +1,121 @@
+using System;
+using GalraNo.Core;
+using GalraNo.Data;
+using GalraNo.GaldaRel.Data;
+
+namespace GalraNo.NextMD.Data
+{
+    /// <summary>
+    /// The schema version of a client or portal server database (table nextmd_db_version); an empty
+    /// VersionNumber where the database holds none.
+    /// </summary>
+    [Serializable]
+    public class NextMDDBSchemaVersion
+    {
+        public NextMDDBSchemaVersion()
+        {
+            VersionNumber = string.Empty;
+        }
+
+        public NextMDDBSchemaVersion(string versionNumber)
+        {
+            VersionNumber = versionNumber ?? string.Empty;
+        }
+
+        public string VersionNumber { get; set; }
+
+        public override string ToString()
+        {
+            return VersionNumber;
+        }
+    }
+
+    /// <summary>
+    /// A connection to a client database (or to the portal server database) through the ODBC data
+    /// source a configuration names.
+    /// </summary>
+    public class ClientDatabaseConnection : DatabaseClient
+    {
+        private readonly bool m_IsServerDB;
+        private readonly string m_LogTargetName;
+        private NextMDDBSchemaVersion m_Version;
+
+        /// <summary>The database of this process.</summary>
+        public ClientDatabaseConnection()
+            : base()
+        {
+            m_LogTargetName = string.Empty;
+        }
+
+        public ClientDatabaseConnection(OdbcDataSource dsn)
+            : this(dsn, dsn.IsPortalServerDB, string.Empty)
+        {
+        }
+
+        public ClientDatabaseConnection(OdbcDataSource dsn, bool isServerDB)
+            : this(dsn, isServerDB, string.Empty)
+        {
+        }
+
+        public ClientDatabaseConnection(OdbcDataSource dsn, bool isServerDB, string logTargetName)
+            : base(new InstanceMgr(dsn.Dsn), dsn.Dsn,
+                   dsn.UseWindowsAuthentication || string.IsNullOrEmpty(dsn.Uid) ? null : dsn.Uid,
+                   dsn.UseWindowsAuthentication || string.IsNullOrEmpty(dsn.Uid) ? null : dsn.Password)
+        {
+            m_IsServerDB = isServerDB;
+            m_LogTargetName = logTargetName ?? string.Empty;
+        }
+
+        /// <summary>True for the portal server's own database.</summary>
+        public bool IsNextMDServerDB
+        {
+            get { return m_IsServerDB; }
+        }
+
+        /// <summary>The same as IsNextMDServerDB, under the name the GaldaRel files use.</summary>
+        public bool IsGaldaRelServerDB
+        {
+            get { return m_IsServerDB; }
+        }
+
+        public string LogTargetName
+        {
+            get { return m_LogTargetName; }
+        }
+
+        /// <summary>The database's schema version, read once per connection.</summary>
+        public NextMDDBSchemaVersion Version
+        {
+            get
+            {
+                if (m_Version == null)
+                {
+                    string version = string.Empty;
+                    try
+                    {
+                        if (DoesTableExist("nextmd_db_version"))
+                            version = Convert.ToString(ExecuteSmartValue("SELECT MAX(version_number) FROM nextmd_db_version").Value);
+                    }
+                    catch (SmartDBException)
+                    {
+                        version = string.Empty;
+                    }
+                    m_Version = new NextMDDBSchemaVersion(version);
+                }
+                return m_Version;
+            }
+        }
+
+        public bool DoesTableExist(string tableName)
+        {
+            return ExecuteScalar("SELECT COUNT(*) FROM information_schema.tables WHERE LOWER(table_name) = LOWER(@table_name)",
+                new SmartParam("@table_name", tableName)) > 0;
+        }
+
+        public bool DoesColumnExist(string tableName, string columnName)
+        {
+            return ExecuteScalar("SELECT COUNT(*) FROM information_schema.columns WHERE LOWER(table_name) = LOWER(@table_name) AND LOWER(column_name) = LOWER(@column_name)",
+                new SmartParam("@table_name", tableName), new SmartParam("@column_name", columnName)) > 0;
+        }
+    }
+}

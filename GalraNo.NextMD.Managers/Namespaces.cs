@@ -1,0 +1,1 @@
+namespace GalraNo.NextMD.Managers { internal static class NamespaceMarker { } }

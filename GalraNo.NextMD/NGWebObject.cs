@@ -1,0 +1,261 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using GalraNo.Core.ExceptionHandling;
+using GalraNo.Data;
+using GalraNo.NextMD.Core;
+using GalraNo.NextMD.Data;
+
+namespace GalraNo.GaldaRel
+{
+    /// <summary>
+    /// Base of the portal's database objects: its id and the audit columns every table carries
+    /// (row_id, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp), reading them
+    /// from a data reader and saving through the SQL its subclass gives (insert where the exists query
+    /// counts no row, else update).
+    /// </summary>
+    [Serializable]
+    public class NGWebObject : NGWebEntity, ISaveable
+    {
+        public NGWebObject()
+        {
+            Id = Guid.NewGuid().ToString().ToUpper();
+            DeleteInd = "N";
+            CreatedBy = string.Empty;
+            ModifiedBy = string.Empty;
+            CreateTimestamp = DateTime.Now;
+            ModifyTimestamp = CreateTimestamp;
+            LastErrorMessage = string.Empty;
+        }
+
+        /// <summary>Copies the base fields of another object.</summary>
+        public NGWebObject(NGWebObject src)
+            : this()
+        {
+            if (src == null)
+                return;
+            Id = src.Id;
+            Name = src.Name;
+            DeleteInd = src.DeleteInd;
+            CreatedBy = src.CreatedBy;
+            ModifiedBy = src.ModifiedBy;
+            CreateTimestamp = src.CreateTimestamp;
+            ModifyTimestamp = src.ModifyTimestamp;
+        }
+
+        /// <summary>Reads every column of the reader's current row through SetValue.</summary>
+        public NGWebObject(IDataReader reader)
+            : this()
+        {
+            for (int i = 0; i < reader.FieldCount; i++)
+                SetValue(i, ref reader);
+        }
+
+        public string DeleteInd { get; set; }
+
+        public string CreatedBy { get; set; }
+
+        public string ModifiedBy { get; set; }
+
+        public DateTime CreateTimestamp { get; set; }
+
+        public DateTime ModifyTimestamp { get; set; }
+
+        public string LastErrorMessage { get; set; }
+
+        /// <summary>The value of a column, null for a database null.</summary>
+        protected object ExtractField(IDataReader reader, int index)
+        {
+            return reader.IsDBNull(index) ? null : reader.GetValue(index);
+        }
+
+        /// <summary>Takes the base columns; a subclass handles its own and passes the rest here.</summary>
+        protected virtual bool SetValue(int index, ref IDataReader reader)
+        {
+            object val = ExtractField(reader, index);
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "ROW_ID":
+                    Id = Convert.ToString(val);
+                    break;
+                case "DELETE_IND":
+                    DeleteInd = Convert.ToString(val);
+                    break;
+                case "CREATED_BY":
+                    CreatedBy = Convert.ToString(val);
+                    break;
+                case "MODIFIED_BY":
+                    ModifiedBy = Convert.ToString(val);
+                    break;
+                case "CREATE_TIMESTAMP":
+                    if (val != null)
+                        CreateTimestamp = Convert.ToDateTime(val);
+                    break;
+                case "MODIFY_TIMESTAMP":
+                    if (val != null)
+                        ModifyTimestamp = Convert.ToDateTime(val);
+                    break;
+                default:
+                    break;
+            }
+            return true;
+        }
+
+        #region SQL of the subclass
+
+        protected virtual string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return null;
+        }
+
+        protected virtual SmartParam[] SQLExistsValues(ClientDatabaseConnection cdb)
+        {
+            return new SmartParam[] { new SmartParam("@Id", Id) };
+        }
+
+        protected virtual string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return null;
+        }
+
+        /// <summary>
+        /// The parameters an insert and an update share: the object's id and name, its delete flag, who
+        /// created and changed it (also under the nx_ names of the portal tables) and when.
+        /// </summary>
+        protected virtual SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            string user = currentUser == null ? string.Empty : currentUser.Id;
+            if (string.IsNullOrEmpty(CreatedBy))
+                CreatedBy = user;
+            ModifiedBy = user;
+            ModifyTimestamp = DateTime.Now;
+            return new SmartParam[]
+            {
+                new SmartParam("@Id", Id),
+                new SmartParam("@Name", Name),
+                new SmartParam("@delete_ind", DeleteInd),
+                new SmartParam("@created_by", CreatedBy),
+                new SmartParam("@nx_created_by", CreatedBy),
+                new SmartParam("@create_timestamp", CreateTimestamp),
+                new SmartParam("@modified_by", ModifiedBy),
+                new SmartParam("@nx_modified_by", ModifiedBy),
+                new SmartParam("@modify_timestamp", ModifyTimestamp)
+            };
+        }
+
+        protected virtual SmartParam[] SQLInsertValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return SQLCommonInsertUpdateValues(cdb, currentUser);
+        }
+
+        protected virtual string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return null;
+        }
+
+        protected virtual SmartParam[] SQLUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return SQLCommonInsertUpdateValues(cdb, currentUser);
+        }
+
+        #endregion
+
+        /// <summary>True where the subclass's exists query counts a row for this object.</summary>
+        public virtual bool Exists(ClientDatabaseConnection cdb)
+        {
+            string sql = SQLExistsStatement(cdb);
+            if (string.IsNullOrEmpty(sql))
+                return false;
+            return cdb.ExecuteScalar(sql, SQLExistsValues(cdb)) > 0;
+        }
+
+        /// <summary>
+        /// Inserts or updates the object's row for the given user. A failure is kept in
+        /// LastErrorMessage, reported to the exception handler and answered with false.
+        /// </summary>
+        public virtual bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            try
+            {
+                LastErrorMessage = string.Empty;
+                string sql;
+                SmartParam[] parms;
+                if (Exists(cdb))
+                {
+                    sql = SQLUpdateStatement(cdb);
+                    parms = SQLUpdateValues(cdb, currentUser);
+                }
+                else
+                {
+                    sql = SQLInsertStatement(cdb);
+                    parms = SQLInsertValues(cdb, currentUser);
+                }
+                if (string.IsNullOrEmpty(sql))
+                    throw new NotSupportedException(GetType().Name + " has no SQL to save it with.");
+                cdb.ExecuteNonQuery(sql, parms);
+                return true;
+            }
+            catch (Exception ex)
+            {
+                LastErrorMessage = UtilityFunctions.RecursiveExceptionMessage(ex);
+                ExceptionHandler.ShowGUI = false;
+                ExceptionHandler.HandleException(ex);
+                return false;
+            }
+        }
+
+        /// <summary>Sends the object on to the portal; objects that have nothing to send answer true.</summary>
+        public virtual bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return true;
+        }
+    }
+
+    /// <summary>An object the message processors save for a user once a message is processed.</summary>
+    public interface ISaveable
+    {
+        bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser);
+    }
+
+    /// <summary>A list of portal objects, filled from a query's rows by the type's (IDataReader) constructor.</summary>
+    [Serializable]
+    public class NGWebArrayList<T> : List<T> where T : NGWebObject
+    {
+        public NGWebArrayList()
+        { }
+
+        public NGWebArrayList(IEnumerable<T> src)
+            : base(src)
+        { }
+
+        public string LastErrorMessage { get; protected set; }
+
+        protected void LoadFromDatabase(ClientDatabaseConnection cdb, DBCommand cmd)
+        {
+            System.Reflection.ConstructorInfo ci = typeof(T).GetConstructor(new Type[] { typeof(IDataReader) });
+            using (IDataReader reader = cmd.ExecuteReader())
+            {
+                while (reader.Read())
+                    Add((T)ci.Invoke(new object[] { reader }));
+            }
+        }
+
+        /// <summary>The objects of that id.</summary>
+        public List<T> FindById(string id)
+        {
+            return FindAll(o => UtilityFunctions.GuidCompare(o.Id, id) || o.Id == id);
+        }
+    }
+
+    /// <summary>Portal objects by id.</summary>
+    [Serializable]
+    public class NGWebDictionary<T> : Dictionary<string, T> where T : NGWebObject
+    {
+        public NGWebDictionary()
+        { }
+
+        public NGWebDictionary(IDictionary<string, T> src)
+            : base(src)
+        { }
+    }
+}
