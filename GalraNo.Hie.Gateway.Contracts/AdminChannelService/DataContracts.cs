@@ -2,6 +2,7 @@
 // calls with the members they use.
 using System;
 using System.Collections.Generic;
+using System.Runtime.Serialization;
 using GalraNo.Hie.Gateway.Contracts.Configuration;
 
 namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
@@ -15,6 +16,9 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
         public UserContextDto UserContext { get; set; }
         public HieConfiguration HieConfiguration { get; set; }
     }
+    /// <summary>One RHIO service's settings to check (the admin site's new-RHIO wizard sends one step at a time).</summary>
+    [KnownType(typeof(Configuration.Pix.Pix)), KnownType(typeof(Configuration.Xds.Xds)), KnownType(typeof(Audit)),
+     KnownType(typeof(GalraNoService)), KnownType(typeof(ContentGeneration))]
     public partial class ValidateConfigurationRequest : IUserContextEnforceable
     {
         public UserContextDto UserContext { get; set; }
@@ -53,9 +57,11 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
         public Logger HieLoggerConfiguration { get; set; }
         public AdvancedLoggingOptions AdvancedLoggingOptions { get; set; }
     }
-    /// <summary>Further logging switches (members not written yet: see the admin site, part 271).</summary>
+    /// <summary>Further logging switches: the network trace and the WCF message log.</summary>
     public partial class AdvancedLoggingOptions
     {
+        public bool NetworkLogEnabled { get; set; }
+        public bool ServiceLogEnabled { get; set; }
     }
     public partial class GetCertificateRequest : IUserContextEnforceable
     {
@@ -152,9 +158,12 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
 {
     public enum HieRecipientTypeDto { Provider, FreeForm }
     public enum ReferralRecipientDirection { Inbound, Outbound }
-    public partial class HieRecipientDto
+    public partial class HieRecipientDto : IUserContextEnforceable
     {
+        public UserContextDto UserContext { get; set; }
         public Guid Id { get; set; }
+        public int CreatedBy { get; set; }
+        public int ModifiedBy { get; set; }
         public string Email { get; set; }
         public HieRecipientTypeDto RecipientType { get; set; }
     }
@@ -169,8 +178,9 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
         public string EmailAddress { get; set; }
         public ReferralRecipientDirection Direction { get; set; }
     }
-    public partial class EmailCredentialsDto
+    public partial class EmailCredentialsDto : IUserContextEnforceable
     {
+        public UserContextDto UserContext { get; set; }
         public Guid UniqueId { get; set; }
         public Guid EmailId { get; set; }
         public string UserName { get; set; }
@@ -179,20 +189,26 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
         public int CreatedBy { get; set; }
         public int ModifiedBy { get; set; }
     }
-    public partial class InboundReferralRecipientDto
+    public partial class InboundReferralRecipientDto : IUserContextEnforceable
     {
+        public UserContextDto UserContext { get; set; }
+        public int CreatedBy { get; set; }
+        public int ModifiedBy { get; set; }
         public Guid UniqueId { get; set; }
         public Guid HieRecipientId { get; set; }
         public string PracticeId { get; set; }
         public Guid ProviderId { get; set; }
         public string DeleteIndicator { get; set; }
     }
-    public partial class OutboundReferralRecipientDto
+    public partial class OutboundReferralRecipientDto : IUserContextEnforceable
     {
+        public UserContextDto UserContext { get; set; }
+        public int CreatedBy { get; set; }
+        public int ModifiedBy { get; set; }
         public Guid UniqueId { get; set; }
         public Guid HieRecipientId { get; set; }
         public string PracticeId { get; set; }
-        public Guid ProviderId { get; set; }
+        public Guid? ProviderId { get; set; }
         public string ExternalPracticeId { get; set; }
         public string DeleteIndicator { get; set; }
     }
@@ -218,8 +234,12 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
 
 namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
 {
-    /// <summary>The gateway's log4net settings as the admin channel carries them (members not written yet: see the admin site, part 271).</summary>
+    /// <summary>The gateway's log settings as the admin channel carries them: the folder of the RHIOs' log files.</summary>
     public partial class Logger
     {
+        public string Directory { get; set; }
+        public bool DisableLogEncryption { get; set; }
     }
 }
+
+namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts { internal static class NamespaceMarker { } }

@@ -3,19 +3,35 @@ using System.Collections.Generic;
 namespace GalraNo.Hie.Gateway.Contracts.Configuration
 {
     /// <summary>
-    /// The gateway's configuration as the admin channel carries it: its regional exchanges (RHIOs). Only the members
-    /// that callers outside the admin site use are written; the per-profile settings (PIX, XDS, content generation,
-    /// audit) that the admin site maps are still to come with part 271.
+    /// The gateway's configuration as the admin channel carries it: its regional exchanges (RHIOs) and the XDS
+    /// recipient settings.
     /// </summary>
     public partial class HieConfiguration
     {
         public List<Rhio> Rhios { get; set; }
+
+        public XdsRecipient XdsRecipient { get; set; }
     }
 
-    /// <summary>One regional exchange: its name (Id), the external system it stands for, and its flags.</summary>
+    /// <summary>
+    /// One regional exchange: its name (Id), the external system it stands for, its flags, and the settings of its
+    /// services (PIX/PDQ, XDS, the GalraNo service, content generation, audit).
+    /// </summary>
     public partial class Rhio
     {
+        public Rhio()
+        {
+        }
+
+        public Rhio(string id, string description)
+        {
+            Id = id;
+            Description = description;
+        }
+
         public string Id { get; set; }
+
+        public string Description { get; set; }
 
         public int ExternalSystemId { get; set; }
 
@@ -27,5 +43,15 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
         public bool? Consent { get; set; }
 
         public string LogFilePath { get; set; }
+
+        public Pix.Pix Pix { get; set; }
+
+        public Xds.Xds Xds { get; set; }
+
+        public GalraNoService GalraNo { get; set; }
+
+        public ContentGeneration Content { get; set; }
+
+        public Audit Audit { get; set; }
     }
 }

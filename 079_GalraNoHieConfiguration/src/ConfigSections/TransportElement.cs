@@ -23,6 +23,12 @@ namespace GalraNo.Hie.Configuration.ConfigSections
         public TransportType TransportType { get; set; }
 
         [DataMember]
+        public int NumRetries { get; set; }
+
+        [DataMember]
+        public int SleepBetweenRetries { get; set; }
+
+        [DataMember]
         public bool UseTls { get; set; }
 
         [DataMember]
@@ -36,6 +42,9 @@ namespace GalraNo.Hie.Configuration.ConfigSections
     [DependencyValidation]
     public class SecurityElement
     {
+        [DataMember]
+        public string CertificateName { get; set; }
+
         [DataMember]
         public string CertificateThumbPrint { get; set; }
 

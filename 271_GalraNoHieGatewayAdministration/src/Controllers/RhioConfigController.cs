@@ -23,6 +23,7 @@ using GalraNo.Hie.Gateway.Contracts.Configuration.Pix;
 using GalraNo.Hie.Gateway.Contracts.Configuration.Xds;
 using log4net;
 using IMappingEngine=AutoMapper.IMappingEngine;
+using ValidationContext = System.ComponentModel.DataAnnotations.ValidationContext;
 
 
 namespace GalraNo.Hie.Gateway.Administration.Controllers

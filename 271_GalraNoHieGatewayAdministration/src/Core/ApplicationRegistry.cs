@@ -12,8 +12,9 @@ namespace GalraNo.Hie.Gateway.Administration.Core
 			// Each ILog request gets a fresh instance, named after the class receiving it, or the
 			// type being built when there is no parent.
 			For<ILog>().AlwaysUnique().Use(loggerFactory);
+			For<IAdminChannelServiceFactory>().Use<AdminChannelServiceFactory>();
 		}
 
-		private static Func<IContext, ILog> loggerFactory = new Func<IContext, ILog>(containingInstance => LogManager.GetLogger(containingInstance.ParentType ?? containingInstance.BuildStack.Current.ConcreteType));
+		private static Func<IContext, ILog> loggerFactory = new Func<IContext, ILog>(containingInstance => LogManager.GetLogger(containingInstance.ParentType ?? containingInstance.RootType));
 	}
 }

@@ -22,10 +22,10 @@ namespace GalraNo.Hie.Gateway.Administration.Core
             config.CreateMap<Xds, XdsModel>();
             config.CreateMap<XdsModel, Xds>();
 
-            config.CreateMap<PixV3, CustomSoapHeaderModel>().ForMember(cshm => cshm.CustomSoapHeader, c => c.MapFrom(m1 => m1.CustomSoapHeader));
-            config.CreateMap<PixV3Model, CustomSoapHeader>().ForMember(cs => cs.CustomSoapHeader, c => c.MapFrom(m1 => m1.CustomSoapHeaderModel));
-            config.CreateMap<Xds, CustomSoapHeaderModel>().ForMember(cshm => cshm.CustomSoapHeader, c => c.MapFrom(m1 => m1.CustomSoapHeader));
-            config.CreateMap<XdsModel, CustomSoapHeader>().ForMember(cs => cs.CustomSoapHeader, c => c.MapFrom(m1 => m1.CustomSoapHeaderModel));
+            config.CreateMap<PixV3, PixV3Model>().ForMember(cshm => cshm.CustomSoapHeaderModel, c => c.MapFrom(m1 => m1.CustomSoapHeader));
+            config.CreateMap<PixV3Model, PixV3>().ForMember(cs => cs.CustomSoapHeader, c => c.MapFrom(m1 => m1.CustomSoapHeaderModel));
+            config.CreateMap<Xds, XdsModel>().ForMember(cshm => cshm.CustomSoapHeaderModel, c => c.MapFrom(m1 => m1.CustomSoapHeader));
+            config.CreateMap<XdsModel, Xds>().ForMember(cs => cs.CustomSoapHeader, c => c.MapFrom(m1 => m1.CustomSoapHeaderModel));
         }
     }
 }

@@ -3,13 +3,13 @@ using System;
 namespace GalraNo.Hie.Gateway.Administration.Models
 {
     /// <summary>
-    /// The member order sets the values Provider = 0 and Practice = 1; reordering changes the
+    /// The member order sets the values Provider = 0 and FreeForm = 1; reordering changes the
     /// stored values.
     /// </summary>
     public enum HieRecipientType
     {
         Provider,
-        Practice
+        FreeForm
     }
 
     /// <summary>

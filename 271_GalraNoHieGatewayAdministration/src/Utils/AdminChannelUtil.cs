@@ -13,7 +13,7 @@ namespace GalraNo.Hie.Gateway.Administration.Utils
         {
             // Reads the site's own web.config through the web configuration API only to check that
             // a discovery URL is present before building the address.
-            Configuration config = WebConfigurationManager.OpenWebConfiguration("~");
+            System.Configuration.Configuration config = WebConfigurationManager.OpenWebConfiguration("~");
 
             if (config.AppSettings.Settings[
                     "DiscoveryServiceUrl"] !=

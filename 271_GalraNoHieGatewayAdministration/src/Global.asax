@@ -1,0 +1,1 @@
+<%@ Application Inherits="GalraNo.Hie.Gateway.Administration.MvcApplication" Language="C#" %>
