@@ -114,6 +114,11 @@ namespace GalraNo.Core
             return IsNullOrEmpty ? (int?)null : GetInt32();
         }
 
+        public short? GetNullableInt16()
+        {
+            return IsNullOrEmpty ? (short?)null : GetInt16();
+        }
+
         public decimal GetDecimal()
         {
             if (IsNull)
@@ -168,6 +173,12 @@ namespace GalraNo.Core
         public bool GetIndicatorSafe()
         {
             return GetBooleanSafe();
+        }
+
+        /// <summary>The value as an indicator's text: "Y" where it reads as true, else "N".</summary>
+        public string GetBooleanString()
+        {
+            return GetBooleanSafe() ? "Y" : "N";
         }
 
         /// <summary>A database uniqueidentifier as its text (callers do new Guid(...) or compare text).</summary>
@@ -230,6 +241,13 @@ namespace GalraNo.Core
         {
             try { return GetDateTime(); }
             catch (FormatException) { return DateTime.MinValue; }
+        }
+
+        /// <summary>The date, or null where there is none or it does not read as a date.</summary>
+        public DateTime? GetNullableDateTimeSafe()
+        {
+            DateTime d = GetDateTimeSafe();
+            return d == DateTime.MinValue ? (DateTime?)null : d;
         }
 
         /// <summary>The date as yyyyMMdd, or an empty string when there is none.</summary>

@@ -21,9 +21,9 @@ namespace GalraNo.Data
             Char, CHAR = Char, NGChar = Char, DBChar = Char, CharType = Char, SmallChar = Char, eCHAR = Char, ENUM = Char,
             Text, dbText = Text, CLOB = Text,
             Int, INT = Int, Integer = Int, INTEGER = Int, NGInteger = Int, IntType = Int, Int32 = Int, eINT32 = Int, DBINT = Int,
-            SMALLINT, NGSmallInt = SMALLINT, SmallIntType = SMALLINT,
+            SMALLINT, NGSmallInt = SMALLINT, SmallIntType = SMALLINT, NGTime = SMALLINT,
             Decimal, DBDecimal = Decimal, NGAmount = Decimal,
-            DateTime, DATETIME = DateTime, DBDate = DateTime, DATE = DateTime, TIMESTAMP = DateTime, NGTime = DateTime, DateTimeInt = DateTime,
+            DateTime, DATETIME = DateTime, DBDate = DateTime, DATE = DateTime, TIMESTAMP = DateTime, DateTimeInt = DateTime,
             Guid, Uniqueidentifier = Guid, UNIQUEIDENTIFIER = Guid, NGUniqueId = Guid, GUIDType = Guid, eGuid = Guid, SYSGUID = Guid,
             VarBinary, BLOB = VarBinary,
             BIT, Boolean = BIT

@@ -2,3 +2,4 @@
 namespace GalraNo.Data.IPC { internal static class NamespaceMarker { } }
 namespace GalraNo.Data.Data_Access.ACP { internal static class NamespaceMarker { } }
 namespace GalraNo.Data.DataAccess { internal static class NamespaceMarker { } }
+namespace GalraNo.Data.Interfaces.DataAccess.FinancialTransaction { internal static class NamespaceMarker { } }

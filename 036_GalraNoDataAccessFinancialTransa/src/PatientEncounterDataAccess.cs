@@ -870,19 +870,19 @@ namespace GalraNo.DataAccess.FinancialTransaction
                 // result code, the message and the encounter id are copied into the result.
                 for (var outputindex = 0; outputindex < sp.Count; outputindex++)
                 {
-                    if (sp[outputindex].direction == ParameterDirection.Output)
+                    if (sp[outputindex].Direction == ParameterDirection.Output)
                     {
-                        SmartValue val = sp[outputindex].Value;
+                        SmartValue val = new SmartValue(sp[outputindex].Value);
 
-                        if (sp[outputindex].paramName == "po_result_code")
+                        if (sp[outputindex].Name == "po_result_code")
                         {
                             addPatientEncounterResultData.ResultCode = val.GetInt32Safe();
                         }
-                        else if (sp[outputindex].paramName == "po_result_message")
+                        else if (sp[outputindex].Name == "po_result_message")
                         {
                             addPatientEncounterResultData.ResultMessage = val.GetString();
                         }
-                        else if (sp[outputindex].paramName == "pio_enc_id")
+                        else if (sp[outputindex].Name == "pio_enc_id")
                         {
                             addPatientEncounterResultData.EncId = val.GetSysGuidSafe();
                         }

@@ -6,7 +6,7 @@ using GalraNo.Contract.FinancialTransaction;
 using GalraNo.Core;
 using GalraNo.Data;
 using System.Data;
-using GalraNo.Data.DBCommand;
+using static GalraNo.Data.DBCommand;
 
 
 namespace GalraNo.DataAccess.FinancialTransaction

@@ -62,7 +62,8 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
         /// <summary>
         /// Implicit values 0 to 13 by position. Add new members only at the end.
         /// </summary>
-        mmSettled, mmAuthorized, mmDeclined, mmVoided, mmCanceled, mmQued, mmUnkown, mmNotAuth, mmDenied, mmApproved, mmCaptured, mmSettledError, mmSaveOnFile, mmNone
+        mmSettled, mmAuthorized, mmDeclined, mmVoided, mmCanceled, mmQued, mmUnkown, mmNotAuth, mmDenied, mmApproved, mmCaptured, mmSettledError, mmSaveOnFile, mmNone,
+        MessageVendorValidationDeclineErrorCode
     }
 
     public enum ETCardType
@@ -71,7 +72,8 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
         /// Starts at 1, so default(ETCardType) is 0, which matches no named member. Following
         /// values count up: mmMasterCard is 2 and mmNone is 5.
         /// </summary>
-        mmVisa = 1, mmMasterCard, mmAmericanExpress, mmDiscover, mmNone
+        mmVisa = 1, mmMasterCard, mmAmericanExpress, mmDiscover, mmNone,
+        Visa = mmVisa, Mastercard = mmMasterCard, AMEX = mmAmericanExpress, Discover = mmDiscover, Unknown = mmNone
     }
 
     public enum ETranType
@@ -99,7 +101,9 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
         mmCreditCard = 0x00,
         mmDebitCard = 0x01,
         mmETCheck = 0x02,
-        mmNone = 0x03
+        mmNone = 0x03,
+        P2PCheck = mmETCheck,
+        IVR = 0x04
     }
 
     public enum ValidationErrorCodes
@@ -108,7 +112,8 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
         /// Values follow declaration order from mmNone = 0. For example, mmInvalidAmount is 3. Add
         /// new codes only at the end.
         /// </summary>
-        mmNone = 0, mmInvalidAddress, mmInvalidCardEntryMethod, mmInvalidAmount, mmInvalidZip, mmInvalidCountry, mmInvalidState, mmInvalidCity, mmInvalidMerchantID, mmInvalidStoreID, mmInvalidTerminalID, mmInvalidAccountType, mmInvalidPatientName, mmInvalidPatientID, mmInvalidExpiration, mmInvalidTrackData, mmInvalidCardNbr, mmInvalidRoutingNbr, mmInvalidAcctNbr, mmNoResponsefromVendor, mmInvalidRefID, mmInvalidRegKey, mmInvalidPayMethod, mmAuthenticationFail, mmNoOrigVendorTransID, mmNotOrigVendor, mmInvalidAcctHolderFirstName, mmInvalidAcctHolderLastName
+        mmNone = 0, mmInvalidAddress, mmInvalidCardEntryMethod, mmInvalidAmount, mmInvalidZip, mmInvalidCountry, mmInvalidState, mmInvalidCity, mmInvalidMerchantID, mmInvalidStoreID, mmInvalidTerminalID, mmInvalidAccountType, mmInvalidPatientName, mmInvalidPatientID, mmInvalidExpiration, mmInvalidTrackData, mmInvalidCardNbr, mmInvalidRoutingNbr, mmInvalidAcctNbr, mmNoResponsefromVendor, mmInvalidRefID, mmInvalidRegKey, mmInvalidPayMethod, mmAuthenticationFail, mmNoOrigVendorTransID, mmNotOrigVendor, mmInvalidAcctHolderFirstName, mmInvalidAcctHolderLastName,
+        BadCC = mmInvalidCardNbr, InvalidECheckRoutingNumber = mmInvalidRoutingNbr
     }
 
     public enum VendorType
@@ -118,6 +123,7 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
         /// </summary>
         None,
         Instamed,
-        Transfirst
+        Transfirst,
+        TransFirst = Transfirst
     }
 }

@@ -150,7 +150,7 @@ namespace GalraNo.Erx.SureScripts.ClientConfirmation
         {
             // The DSN list is loaded only when the data file sits next to the executable. When the
             // file is missing, the combo box stays empty and the user has to add a DSN by hand.
-            if (File.Exists(Path.Combine(Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), "GaldaRelServices.dat")))
+            if (File.Exists(Path.Combine(Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), DSNReader.DSN_FILE)))
             {
                 DSNReader dsnReader = new DSNReader();
                 cboDSN.DataSource = dsnReader.GetDSNs();

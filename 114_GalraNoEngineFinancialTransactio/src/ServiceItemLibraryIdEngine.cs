@@ -25,7 +25,7 @@ namespace GalraNo.Engine.FinancialTransaction
         /// The parms argument is ignored here; subclasses read their data access objects from it
         /// themselves.
         /// </summary>
-        public ServiceItemLibraryIdEngine(Data.DataAccessEnvironment parms = null)
+        public ServiceItemLibraryIdEngine(DataAccessEnvironment parms = null)
         {
           
         }

@@ -6,6 +6,7 @@ using System.Linq;
 using System.Reflection;
 using System.Text;
 using GalraNo.Contract.FinancialTransaction;
+using CommonData = GalraNo.Contract.FinancialTransaction.CommonData;
 using GalraNo.Data;
 using GalraNo.Engine.FinancialTransaction;
 using GalraNo.Epm.Components.SignificantEvents;
@@ -652,7 +653,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
             if (firstCharge != null)
             {
                 string practiceId = firstCharge.PracticeId;
-                if (!ChargeEngine.AreTaxesDisabled(practiceId, ref practiceTaxes))
+                if (!ChargeEngine.AreTaxesDisabled(practiceId, out practiceTaxes))
                 {
                     var taxCharges = GetTaxCharges(originalCharges);
 
@@ -670,7 +671,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
         public void CreateTaxChargesWithEncounterId(Guid encounterId, string practiceId)
         {
             PracticeTaxesData practiceTaxes = null;
-            if (!ChargeEngine.AreTaxesDisabled(practiceId, ref practiceTaxes))
+            if (!ChargeEngine.AreTaxesDisabled(practiceId, out practiceTaxes))
             {
                 IEnumerable<ChargeData> originalCharges = null;
                 originalCharges = ChargeEngine.GetCollectionOfChargesWithEncounterId(encounterId, practiceTaxes);
@@ -681,7 +682,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
         public void CreateTaxChargesWithEncounterIdAndChargeId(Guid encounterId, Guid chargeId, string practiceId)
         {
             PracticeTaxesData practiceTaxes = null;
-            if (!ChargeEngine.AreTaxesDisabled(practiceId, ref practiceTaxes))
+            if (!ChargeEngine.AreTaxesDisabled(practiceId, out practiceTaxes))
             {
                 IEnumerable<ChargeData> originalCharges = null;
                 originalCharges = ChargeEngine.GetCollectionOfChargesWithEncounterIdAndChargeId(encounterId, chargeId, practiceTaxes);
@@ -692,7 +693,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
         public void CreateTaxChargesWithInvoiceId(Guid invoiceId, string practiceId)
         {
             PracticeTaxesData practiceTaxes = null;
-            if (!ChargeEngine.AreTaxesDisabled(practiceId, ref practiceTaxes))
+            if (!ChargeEngine.AreTaxesDisabled(practiceId, out practiceTaxes))
             {
                 IEnumerable<ChargeData> originalCharges = null;
                 originalCharges = ChargeEngine.GetCollectionOfChargesWithInvoiceId(invoiceId, practiceTaxes);
@@ -702,7 +703,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
         public void CreateTaxChargesWithInvoiceIdAndChargeId(Guid invoiceId, Guid chargeId, string practiceId)
         {
             PracticeTaxesData practiceTaxes = null;
-            if (!ChargeEngine.AreTaxesDisabled(practiceId, ref practiceTaxes))
+            if (!ChargeEngine.AreTaxesDisabled(practiceId, out practiceTaxes))
             {
                 IEnumerable<ChargeData> originalCharges = null;
                 originalCharges = ChargeEngine.GetCollectionOfChargesWithInvoiceIdAndChargeId(invoiceId, chargeId, practiceTaxes);
@@ -2675,16 +2676,16 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
 
         /// <summary>
         /// Records a status change from "In Progress" to the new status. The encounter id is placed
-        /// in the Charge source slot.
+        /// in the encounter source slot.
         /// </summary>
         private void LogSigEvents(PatientEncounterData encounter, string newStatus, MITAREXSigEvents sigEvents)
         {
             //Do sig event
             MITAREXEvent eve = new MITAREXEvent();
             eve = sigEvents.QuickAdd();
-            eve.Parent.MMSourceIDs[SourceIDConstants.Person].ID = encounter.PersonId.ToString();
-            eve.Parent.MMSourceIDs[SourceIDConstants.Charge].ID = encounter.EncounterId.ToString();
-            eve.ID = EventIDConstants.Charge_Status_Change;
+            eve.Parent.MMSourceIDs[SourceIDConstants.mmSourcePersonID].ID = encounter.PersonId.ToString();
+            eve.Parent.MMSourceIDs[SourceIDConstants.mmSourceEncounterID].ID = encounter.EncounterId.ToString();
+            eve.ID = EventIDConstants.mmEncounterStatusChange;
             eve.OldData = "In Progress";
             eve.NewData = newStatus;
             eve.PracticeID = encounter.PracticeId;

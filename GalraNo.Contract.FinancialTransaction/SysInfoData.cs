@@ -1,0 +1,10 @@
+using System;
+
+namespace GalraNo.Contract.FinancialTransaction
+{
+    public class SysInfoData
+    {
+        public bool DebugLogging { get; set; }
+        public bool TraceLogging { get; set; }
+    }
+}

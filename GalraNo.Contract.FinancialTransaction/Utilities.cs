@@ -1,0 +1,35 @@
+using System;
+using System.Globalization;
+
+namespace GalraNo.Contract.FinancialTransaction
+{
+    /// <summary>Conversions the data access and engines share: dates as statement text, empty ids.</summary>
+    public static class Utilities
+    {
+        /// <summary>The date as yyyy-MM-dd HH:mm:ss.fff text; null where there is none (DateTime.MinValue).</summary>
+        public static string FormatDateToString(DateTime date)
+        {
+            return date == DateTime.MinValue ? null : date.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture);
+        }
+
+        public static string FormatDateToString(DateTime? date)
+        {
+            return date.HasValue ? FormatDateToString(date.Value) : null;
+        }
+
+        public static bool IsNullOrEmpty(this Guid value)
+        {
+            return value == Guid.Empty;
+        }
+
+        public static bool IsNullOrEmpty(this Guid? value)
+        {
+            return !value.HasValue || value.Value == Guid.Empty;
+        }
+
+        public static Guid SafeGuid(this Guid? value)
+        {
+            return value ?? Guid.Empty;
+        }
+    }
+}

@@ -1,0 +1,199 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using GalraNo.Contract.FinancialTransaction;
+using GalraNo.Core;
+using GalraNo.Data;
+using GalraNo.DataAccess.FinancialTransaction;
+using GalraNo.Engine.FinancialTransaction;
+using Xunit;
+
+namespace GalraNo.FinancialTransaction.Tests
+{
+    // Runs against the local database that db/setup.sh makes (DSN Interface58UD2), tables of
+    // db/150_financial_transaction.sql. The engines open their own clients on the process instance.
+    [Collection("FinancialTransactionDatabase")]
+    public class ChargePaymentTests : IDisposable
+    {
+        private const string Dsn = "Interface58UD2";
+        private const string User = "testuser";
+        private const string Password = "<password>";
+        private const string Practice = "9901";
+        private readonly DatabaseClient db;
+        private readonly Guid encounterId = Guid.NewGuid();
+        private readonly Guid personId = Guid.NewGuid();
+        private readonly Guid payerId = Guid.NewGuid();
+
+        public ChargePaymentTests()
+        {
+            InstanceMgr.InitializeProcessInstance(new InstanceMgr("GalraNo.FinancialTransaction.Tests"));
+            db = new DatabaseClient(InstanceMgr.ProcessInstance, Dsn, User, Password);
+            Clean();
+        }
+
+        public void Dispose()
+        {
+            Clean();
+            db.Dispose();
+        }
+
+        private void Clean()
+        {
+            db.ExecuteNonQuery("DELETE FROM trans_detail WHERE practice_id = @p", new SmartParam("@p", Practice));
+            db.ExecuteNonQuery("DELETE FROM transactions WHERE practice_id = @p", new SmartParam("@p", Practice));
+            db.ExecuteNonQuery("DELETE FROM charges WHERE practice_id = @p", new SmartParam("@p", Practice));
+            db.ExecuteNonQuery("DELETE FROM patient_procedure WHERE practice_id = @p", new SmartParam("@p", Practice));
+        }
+
+        private ChargeData NewCharge(decimal amount)
+        {
+            return new ChargeData
+            {
+                EnterpriseId = "00001",
+                PracticeId = Practice,
+                ChargeId = Guid.NewGuid(),
+                PersonId = personId,
+                SourceId = encounterId,
+                SourceType = "V",
+                ServiceItemId = "99213",
+                Cpt4CodeId = "99213",
+                Amt = amount,
+                Quantity = 1,
+                UnitPrice = amount,
+                BeginDateOfService = new DateTime(2024, 3, 4),
+                EndDateOfService = new DateTime(2024, 3, 4),
+                Status = "U",
+                SeqNumber = 1,
+                CreateTimestamp = DateTime.Now,
+                ModifyTimestamp = DateTime.Now,
+                StatementAgingDate = new DateTime(2024, 3, 4),
+                CreatedBy = 7,
+                ModifiedBy = 7
+            };
+        }
+
+        private PatientProcedureData ProcedureFor(ChargeData charge)
+        {
+            return new PatientProcedureData
+            {
+                UniqId = Guid.NewGuid(),
+                EnterpriseId = charge.EnterpriseId,
+                PracticeId = Practice,
+                PersonId = personId,
+                EncounterId = encounterId,
+                ServiceItemId = charge.ServiceItemId,
+                Cpt4CodeId = charge.Cpt4CodeId,
+                ServiceDate = charge.BeginDateOfService.Value,
+                Units = 1,
+                Amount = charge.Amt,
+                CreatedBy = 7,
+                ModifiedBy = 7,
+                CreateTimestamp = DateTime.Now,
+                ModifyTimestamp = DateTime.Now
+            };
+        }
+
+        // The charge job: the engine splits a new charge to the payer, posts it with its procedure
+        // through the data access in one transaction, and reads it back with its balance.
+        [Fact]
+        public void ChargeIsPostedWithItsProcedureAndReadBack()
+        {
+            var engine = new ChargeEngine();
+            var charge = NewCharge(100m);
+            engine.CalculateBucketsForANewCharge(charge, payerId);
+
+            Assert.True(engine.AddPatientProceduresAndChargesForNewRentalEnc(new[] { charge }, new[] { ProcedureFor(charge) }));
+
+            var read = engine.GetChargesBySource("V", encounterId).Single();
+            Assert.Equal(charge.ChargeId, read.ChargeId);
+            Assert.Equal(100m, read.Amt);
+            Assert.Equal(100m, read.Cob1Amt);
+            Assert.Equal(0m, read.PatientAmt);
+            Assert.True(read.ProcClaimCob1Indicator);
+            Assert.Equal(new DateTime(2024, 3, 4), read.BeginDateOfService);
+            Assert.Equal(100m, read.LineItemBalance);
+            Assert.True(engine.IsLineItemBalanced(read));
+            Assert.Single(new PatientProcedureDataAccess().GetByCpt4Code("99213").Where(p => p.EncounterId == encounterId));
+        }
+
+        // A payer's payment as the posting screens write it: the transaction and its detail line
+        // against the charge (these parts only read such lines; they post the contractual
+        // adjustment on them).
+        private void PostPayment(ChargeData charge, decimal paid)
+        {
+            var transId = Guid.NewGuid();
+            db.ExecuteNonQuery(
+                "INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_amt, post_ind, created_by, modified_by) " +
+                "VALUES (@trans_id, @practice_id, @source_id, 'V', @person_id, @payer_id, 'P', @tran_amt, 'Y', 7, 7)",
+                new SmartParam("@trans_id", transId), new SmartParam("@practice_id", Practice), new SmartParam("@source_id", encounterId),
+                new SmartParam("@person_id", personId), new SmartParam("@payer_id", payerId), new SmartParam("@tran_amt", paid));
+            db.ExecuteNonQuery(
+                "INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, paid_amt, post_ind, created_by, modified_by) " +
+                "VALUES (@trans_id, @charge_id, @practice_id, @source_id, 'V', @paid_amt, 'Y', 7, 7)",
+                new SmartParam("@trans_id", transId), new SmartParam("@charge_id", charge.ChargeId), new SmartParam("@practice_id", Practice),
+                new SmartParam("@source_id", encounterId), new SmartParam("@paid_amt", paid));
+        }
+
+        // The payment job: a payment and its contractual adjustment on a posted charge lower the
+        // line balance the engine reads; the buckets written back through the engine balance it again.
+        [Fact]
+        public void PaymentAndAdjustmentLowerTheBalanceAndBucketsFollow()
+        {
+            var engine = new ChargeEngine();
+            var charge = NewCharge(100m);
+            engine.CalculateBucketsForANewCharge(charge, payerId);
+            Assert.True(engine.AddPatientProceduresAndChargesForNewRentalEnc(new[] { charge }, new[] { ProcedureFor(charge) }));
+
+            PostPayment(charge, -60m);
+            new TransDetailDataAccess().UpdateContractualAutoAdjustmentAmount(charge.ChargeId, -15m);
+
+            Assert.True(new TransDetailEngine().ChargeTransactionDetailPresent(charge.ChargeId));
+            var detail = new TransDetailDataAccess().GetByCharge(charge.ChargeId).Single();
+            Assert.Equal(-60m, detail.PaidAmt);
+            Assert.Equal(-15m, detail.AdjustAmt);
+            Assert.Equal(-60m, new TransactionDataAccess().GetByEncounter(encounterId).Single().TranAmt);
+
+            var read = engine.GetChargesBySource("V", encounterId).Single();
+            Assert.Equal(-75m, read.SumOfTransactionDetail);
+            Assert.Equal(25m, read.LineItemBalance);
+            Assert.False(engine.IsLineItemBalanced(read));
+
+            read.Cob1Amt = read.LineItemBalance;
+            engine.UpdateChargeAmounts(new[] { read });
+            Assert.True(engine.IsLineItemBalanced(engine.GetChargeById(charge.ChargeId)));
+        }
+
+        [Fact]
+        public void AdjustmentOnAChargeWithoutDetailLinesIsRefused()
+        {
+            var ex = Assert.Throws<Exception>(() => new TransDetailDataAccess().UpdateContractualAutoAdjustmentAmount(Guid.NewGuid(), -15m));
+            Assert.Contains("charge id was not found", ex.Message);
+        }
+
+        // Without a payer a new charge is the patient's; a price cut comes off COB1 first, then COB2,
+        // and the patient bucket last.
+        [Fact]
+        public void BucketsOfANewChargeAndOfAPriceCut()
+        {
+            var engine = new ChargeEngine();
+            var selfPay = NewCharge(80m);
+            engine.CalculateBucketsForANewCharge(selfPay, null);
+            Assert.Equal(80m, selfPay.PatientAmt);
+            Assert.Equal(0m, selfPay.Cob1Amt);
+            Assert.False(selfPay.ProcClaimCob1Indicator);
+
+            var split = NewCharge(60m);
+            split.Cob1Amt = 30m;
+            split.Cob2Amt = 20m;
+            split.Cob3Amt = 0m;
+            split.PatientAmt = 10m;
+            split.LineItemBalance = 60m;
+            engine.ProrateCharge(split, 20m, false);
+            Assert.Equal(0m, split.Cob1Amt);
+            Assert.Equal(10m, split.Cob2Amt);
+            Assert.Equal(10m, split.PatientAmt);
+            Assert.False(split.ProcClaimCob1Indicator);
+            Assert.True(split.ProcClaimCob2Indicator);
+        }
+    }
+}
