@@ -9,6 +9,9 @@ Public Enum AlignConstants
     Left = 1
     Center = 2
     Right = 3
+    ' Other versions' names (070 Search.Cpt4Icd9, 035 AlertBox).
+    mmLeft = Left
+    cmLeftTop = Left
 End Enum
 
 ''' <summary>
@@ -55,6 +58,15 @@ Public Enum ListBoxAreaType
 End Enum
 
 ''' <summary>
+''' Another version's names (216 Search) for the areas ItemClick reports: a click on a column's
+''' header (constColumn), and on an item (constText).
+''' </summary>
+Public Enum HitTestConstants
+    ssHitCellContent = ListBoxAreaType.constColumn
+    ssHitCol = ListBoxAreaType.constText
+End Enum
+
+''' <summary>
 ''' Bit values, so buttons held together combine with Or.
 ''' </summary>
 Public Enum ListBoxButton
@@ -75,6 +87,9 @@ Public Enum ListBoxHeaderAppearance
     headerNone = 0
     headerButton = 1
     headerText = 2
+    ' Another version's names (216 Search): no header, and raised (button) headers.
+    lbHeaderNone = headerNone
+    lbHeaderBeveled = headerButton
 End Enum
 
 
@@ -123,12 +138,16 @@ Public Enum ListBoxSort
     sortDscCellItemData = 9
     sortAscItemDataString = 10
     sortDscItemDataString = 11
+    ' Another version's name (216 Search): the cell text, ascending.
+    lbSortText = sortAscending
 End Enum
 
 Public Enum ListboxNoFocusStyle
     noFocusKeepSel = 0
     noFocusFrame = 1
     noFocusNothing = 2
+    ' Another version's name (216 Search): no highlight kept once focus leaves.
+    lbNoHighlight = noFocusNothing
 End Enum
 
 Public Enum ListboxSelectStyle
@@ -164,4 +183,14 @@ Public Enum PictureHAlignments
     Left = 1
     Center = 2
     Right = 3
+    ' Another version's name (216 Search).
+    lbCenter = Center
+End Enum
+
+''' <summary>
+''' The kinds of data UpdateDataType gives a column: text, or whole numbers held as Decimal.
+''' </summary>
+Public Enum DataType
+    ckDataTypeText = 0
+    ckDataTypeInteger = 1
 End Enum

@@ -162,7 +162,7 @@ Partial Public Class MITAREXListBox
 			If Not aRow Is Nothing Then
 				' For the checkbox column the text is ignored and only the column style is set.
 				If mbCheckBox And miCheckBoxColumn = iCol Then
-					aRow.Band.Columns(iCol).Style = ColumnStyle.CheckBox
+					aRow.Band.Columns(iCol).Style = Infragistics.Win.UltraWinGrid.ColumnStyle.CheckBox
 				Else
 					' Errors from the cell assignment below are ignored rather than raised to the
 					' caller.

@@ -80,6 +80,8 @@ Partial Public Class MITAREXListBox
 		OneCharacter = 0
 		AllCharacters = 1
 		None = 2
+		' Another version's name (035 AlertBox).
+		cmChar = OneCharacter
 	End Enum
 
 

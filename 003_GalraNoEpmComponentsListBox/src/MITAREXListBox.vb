@@ -115,7 +115,7 @@ Public Partial Class MITAREXListBox
 	''' <summary>
 	''' Same Hashtable rules apply: values come back as Object, and a missing key gives Nothing.
 	''' </summary>
-	Private m_htColStyles As Hashtable
+	Private m_htColStyles As New Hashtable
 
 	Private Const mmInternalError As String = "Internal error: Invalid object passed to Listbox class."
 
@@ -250,8 +250,8 @@ Public Partial Class MITAREXListBox
 	Private Shared _bbpHeaderEnabledCheck As Boolean = False
 
 	Private malDelChildrenRows As ArrayList
-	Private LEDGER_DESC_COL As String
-	Private LEDGER_ASC_COL As String
+	Private LEDGER_DESC_COL As String = "__ledger_desc"
+	Private LEDGER_ASC_COL As String = "__ledger_asc"
 
 	Private m_oListItems As NGEPMListItems
 
@@ -265,6 +265,7 @@ Public Partial Class MITAREXListBox
 	Private moPrevCellValue As String
 
 	Private mptClick As Point
+	Private mptCurrent As Point
 	Private msItemClickButton As Short
 	Private miItemClickCol As Integer
 

@@ -415,12 +415,12 @@ PROC_EXIT:
                 Else
                     Me.ColumnPicture(miCheckBoxColumn) = mpUnChecked
                 End If
-                Me.ColumnPictureAlign(miCheckBoxColumn) = MITAREXListBox.PictureHAlignments.Center
+                Me.ColumnPictureAlign(miCheckBoxColumn) = PictureHAlignments.Center
             Else
                 Me.CellPicture(lRow, miCheckBoxColumn) = mpUnChecked
                 ' Unchecking any row always clears the header picture.
                 Me.ColumnPicture(miCheckBoxColumn) = mpUnChecked
-                Me.ColumnPictureAlign(miCheckBoxColumn) = MITAREXListBox.PictureHAlignments.Center
+                Me.ColumnPictureAlign(miCheckBoxColumn) = PictureHAlignments.Center
             End If
         End Set
     End Property
@@ -459,10 +459,10 @@ PROC_EXIT:
                 ' does nothing.
                 If Value Then
                     Me.ColumnPicture(miCheckBoxColumn) = mpChecked
-                    Me.ColumnPictureAlign(miCheckBoxColumn) = MITAREXListBox.PictureHAlignments.Center
+                    Me.ColumnPictureAlign(miCheckBoxColumn) = PictureHAlignments.Center
                 Else
                     Me.ColumnPicture(miCheckBoxColumn) = mpUnChecked
-                    Me.ColumnPictureAlign(miCheckBoxColumn) = MITAREXListBox.PictureHAlignments.Center
+                    Me.ColumnPictureAlign(miCheckBoxColumn) = PictureHAlignments.Center
                 End If
             End If
         End Set

@@ -182,6 +182,15 @@ Partial Public Class MITAREXListBox
             Return grd
         End Get
     End Property
+
+    ''' <summary>
+    ''' The grid as a plain control: points taken through it are in the grid's own coordinates.
+    ''' </summary>
+    Private ReadOnly Property AsControl() As System.Windows.Forms.Control
+        Get
+            Return grd
+        End Get
+    End Property
     '*******************************************************************************
     'Procedure: CONTROL ListIndex
     'Purpose:   Returns/Sets mListIndex

@@ -5,4 +5,7 @@ Public Enum BulletTypeEnum
     TextBullet
     ImageBullet
     TextHeader
+    ' Another version's names (115 SessionAlerts): the image bullet, and the header line.
+    mmBullet = ImageBullet
+    mmHeader = TextHeader
 End Enum

@@ -125,7 +125,8 @@ Partial Public Class MITAREXImages
 
         oConv = New System.Drawing.ImageConverter
 
-        oImage = oConv.ConvertFrom(oIcons)
+        ' An icon becomes its bitmap (Mono's ImageConverter converts only bytes).
+        oImage = If(oIcons IsNot Nothing, oIcons.ToBitmap(), oConv.ConvertFrom(oIcons))
 
         Return oImage
 

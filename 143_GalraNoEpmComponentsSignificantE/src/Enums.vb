@@ -235,6 +235,11 @@ Public Enum EventIDConstants
 	mmRecallnotificationVoiceRemindersSent = 209
 	mmChargeDiagICDmapping = 210
 	mmEncounterDiagICDmapping = 211
+	' Another version's names (115 SessionAlerts) for the chart, account and encounter opens.
+	mmMedicalRecIDAccessed = mmChartAccessed
+	mmChartIDAccessed = mmChartAccessed
+	mmAccountIDAccessed = mmAccountAccessed
+	mmEncounterIDAccessed = mmEncounterAccessed
 	
 End Enum
 
@@ -264,5 +269,8 @@ Public Enum SourceIDConstants
 	mmSIMPricingConfigID = 2
 	mmSourcePageID = 3
 	mmSIMPricingTemplateLibID = 3
+	' Another version's names (115 SessionAlerts).
+	mmSourceIDChart = mmSourcePersonID
+	mmSourceIDEncounter = mmSourceEncounterID
 
 End Enum

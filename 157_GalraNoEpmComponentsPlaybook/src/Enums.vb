@@ -239,4 +239,10 @@ Public Enum QBCalls
     mmWRAnesthesiaConcurrencyAuditReportCompleted = 6029
     mmAnesConPrintDoc = 6030
     mmAnesAuditMemRpt = 6031
+    ' The code search dialog's messages (070 Search.Cpt4Icd9): print the CPT4, ICD9 or SIM codes
+    ' found, and a change of patient, on which the dialog closes.
+    mmCPT4PrintFromSearch = 5131
+    mmICD9PrintFromSearch = 5132
+    mmSIMPrintFromSearch = 5133
+    mmChangePatient = 5134
 End Enum

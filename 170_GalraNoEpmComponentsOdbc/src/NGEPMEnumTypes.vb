@@ -12,6 +12,8 @@ Public Enum DBMSList
   ' Another version's names for the same systems (017 ActiveStations, 013 BbpSupport).
   ORACLE = ngOracle
   eSQL = ngSqlServer
+  ' Another version's name (216 Search).
+  kOracle = ngOracle
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.
@@ -59,6 +61,8 @@ Public Enum CounterMode
   ngCounterModeDatabase
   ngCounterModeDisplay
   ngCounterModePrint
+  ' Another version's name (003 ListBox) for taking the next number of a counter.
+  ckCounterGetNext = ngCounterModeGetNext
 End Enum
 Public Enum CounterType
   ngCounterEncounterInvoice = 1

@@ -266,6 +266,14 @@ Public Enum TransTypeFormat
     HDBC = mmFormatBlanktoNullComposite
     FmtPstring = mmFormatBlanktoNullComposite
     FC_INTEGER = mmFormatInt
+    ' Another version's names (003 ListBox): the saved column order and widths are read as text.
+    ckFormatText = mmFormatText
+    fkGreenBar = mmFormatText
+    ' Another version's name (216 Search): a date column.
+    kDate = mmFormatDate
+    ' Another version's names (115 SessionAlerts): text parameters and a binary column.
+    mmOdbcString = mmFormatText
+    mmOdbcBinary = mmFormatBinary
 End Enum
 
 'Sets the type of signature format that is to be used.

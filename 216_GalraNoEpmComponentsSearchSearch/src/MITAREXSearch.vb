@@ -2210,6 +2210,127 @@ Partial Public Class MITAREXSearch
         End With
     End Sub
     ''' <summary>
+    ''' Load Spread With SIM Exception Details: one spread row for each service item row of each
+    ''' listed code, with its prices and the exception's amounts, place of service (shown as its
+    ''' text), modifiers and revenue code.
+    ''' </summary>
+    ''' <param name="lNumExRows">Number of Exception Detail Rows.</param>
+    Private Sub LoadSpreadSIM(ByRef lNumExRows As Integer)
+        Dim iExColumns As Short
+        Dim lExRows As Integer
+        Dim monitor_iCount, spread_iCount, maxspreadRows As Integer
+        Dim sExCode As String
+        Dim bIncludePast As Boolean
+        Dim bExceptionsOnly As Boolean
+
+        maxspreadRows = 0
+        bIncludePast = mctlChkIncludePast.Checked
+        bExceptionsOnly = mctlChkExceptionOnly.Checked
+
+        Me.ClearSpread()
+
+        If msTransExceptionID <> Nothing Then
+            If lNumExRows <> 0 Then
+                For lExRows = 1 To lNumExRows
+                    mobjListBox.ListIndex = lExRows - 1
+                    ' Column 0 of each list row is the service item the exception rows are matched on.
+                    sExCode = Trim(mobjListBox.List(lExRows - 1, 0).Text)
+
+                    ' The rows are read with their values bound as parameters; the two dates are shown as
+                    ' the transaction layer's kDate format would show them.
+                    Dim sSQL As String = "select sim.sim_exception_detail_id, sim.service_item_id, sim.description, sim.cpt4_code_id, sim.eff_date, sim.exp_date, " _
+                                    & "sim.current_price, sim.current_price_facility, sie.amt, sie.fac_amt, sie.place_of_service, sie.modifier_1, sie.modifier_2, sie.revenue_code " _
+                                    & "from service_item_mstr sim LEFT JOIN sim_exception_detail sie ON (sie.service_item_lib_id = sim.service_item_lib_id and sie.sim_exception_detail_id = sim.sim_exception_detail_id and sie.sim_exception_id = @exception_id) " _
+                                    & "where sim.service_item_lib_id = @lib_id and sim.service_item_id = @service_item_id"
+                    Dim colParams As New List(Of GalraNo.Data.SmartParam)
+                    colParams.Add(New GalraNo.Data.SmartParam("@exception_id", msTransExceptionID))
+                    colParams.Add(New GalraNo.Data.SmartParam("@lib_id", msTransLibID))
+                    colParams.Add(New GalraNo.Data.SmartParam("@service_item_id", sExCode))
+                    If bIncludePast = False Then
+                        sSQL = sSQL & " and sim.exp_date >= @today"
+                        colParams.Add(New GalraNo.Data.SmartParam("@today", mcODBC.DBGetDateTime("YYYYMMDD")))
+                    End If
+                    If bExceptionsOnly Then
+                        sSQL = sSQL & " and sie.sim_exception_detail_id is not null"
+                    End If
+                    sSQL = sSQL & " order by sim.service_item_id, sim.eff_date, sim.exp_date"
+
+                    Dim colRows As New List(Of String())
+                    Using oReader As New GalraNo.Data.SmartDataReader(sSQL, mcODBC.GetDataBaseClient(), colParams.ToArray())
+                        Do While oReader.Read()
+                            Dim asRow(14) As String
+                            For iExColumns = 1 To 14
+                                asRow(iExColumns) = If(oReader.IsDBNull(iExColumns - 1), String.Empty, oReader.GetString(iExColumns - 1))
+                            Next iExColumns
+                            asRow(5) = mcODBC.DBFormat(asRow(5), TransTypeFormat.kDate, False)     ' Effective date
+                            asRow(6) = mcODBC.DBFormat(asRow(6), TransTypeFormat.kDate, False)     ' Expiration date
+                            colRows.Add(asRow)
+                        Loop
+                    End Using
+                    monitor_iCount = colRows.Count
+                    ReDim masSQLData(14, monitor_iCount)
+                    For spread_iCount = 1 To monitor_iCount
+                        For iExColumns = 1 To 14
+                            masSQLData(iExColumns, spread_iCount) = colRows(spread_iCount - 1)(iExColumns)
+                        Next iExColumns
+                    Next spread_iCount
+
+                    With mctlSpread
+                        .MaxRows = .MaxRows + monitor_iCount
+                        For spread_iCount = 1 To monitor_iCount
+                            maxspreadRows = maxspreadRows + 1
+                            .row = maxspreadRows
+                            ' Spread columns follow ExDtlSIMSpreadCols, in the order of the select list;
+                            ' the place of service shows as its text.
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMKey
+                            .Text = Trim(masSQLData(1, spread_iCount))
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMSIM
+                            .Text = Trim(masSQLData(2, spread_iCount))
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMSIMDesc
+                            .Text = Trim(masSQLData(3, spread_iCount))
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMCPT4
+                            .Text = Trim(masSQLData(4, spread_iCount))
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMEffDate
+                            .Text = Trim(masSQLData(5, spread_iCount))
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMExpDate
+                            .Text = Trim(masSQLData(6, spread_iCount))
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMNonFacAmount
+                            .Text = Trim(masSQLData(7, spread_iCount))
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMFacAmount
+                            .Text = Trim(masSQLData(8, spread_iCount))
+                            If Trim(masSQLData(9, spread_iCount)) <> Nothing Then
+                                .Col = ExDtlSIMSpreadCols.ngExDtlSIMExNonFacAmount
+                                .Text = Trim(masSQLData(9, spread_iCount))
+                            End If
+                            If Trim(masSQLData(10, spread_iCount)) <> Nothing Then
+                                .Col = ExDtlSIMSpreadCols.ngExDtlSIMExFacAmount
+                                .Text = Trim(masSQLData(10, spread_iCount))
+                            End If
+                            If Trim(masSQLData(11, spread_iCount)) <> Nothing Then
+                                .Col = ExDtlSIMSpreadCols.ngExDtlSIMExPOS
+                                .Text = POSTextFromPOSCode(Trim(masSQLData(11, spread_iCount)))
+                            End If
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMExMod1
+                            .Text = Trim(masSQLData(12, spread_iCount))
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMExMod2
+                            .Text = Trim(masSQLData(13, spread_iCount))
+                            .Col = ExDtlSIMSpreadCols.ngExDtlSIMExRevCode
+                            .Text = Trim(masSQLData(14, spread_iCount))
+                        Next spread_iCount
+                    End With
+                Next lExRows
+            End If
+        End If
+
+        ' Position on the exception amount column; Redraw turned off in ClearSpread is restored.
+        With mctlSpread
+            .Col = ExDtlSIMSpreadCols.ngExDtlSIMExNonFacAmount
+            .row = 1
+            .Action = 0
+            .Redraw = True
+        End With
+    End Sub
+    ''' <summary>
     ''' Clears The Spread.
     ''' </summary>
     ''' <remarks></remarks>

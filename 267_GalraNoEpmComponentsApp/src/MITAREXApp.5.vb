@@ -664,6 +664,10 @@ Public Enum EnterprisePreferenceKeyID
 	CLAIM_PAID_INS_DEF = 4180
 	' Load of an active station row in any practice of the user (017 ActiveStations).
 	ngpUserSpecificPreferences = 4181
+	' Search of a contract's service items narrowed to point-of-sale items (216 Search).
+	kePrefContractModePointOfSaleFilter = 4182
+	' Alerts of the user's own tasks (115 SessionAlerts): the user is passed to the alert lookup.
+	mmgluTask = 4183
 	' Another version's names for the person's client-defined field captions (143 SignificantEvents).
 	PersonUD1 = mmEntDefinedDemo1Caption
 	PersonUD2 = mmEntDefinedDemo2Caption

@@ -1227,5 +1227,23 @@ Public Enum PreferenceKeyID As Integer
     mmTxtRollUpTax = 8009
     ' Dictation medical record counter display (C or D shows the last nine characters).
     DictateCounterPref = 1023
+    ' Search of a contract's service items narrowed to point-of-sale items (216 Search).
+    kePrefContractModePointOfSaleFilter = 1024
+    ' Another version's names (115 SessionAlerts) for the alert preferences: which screens show
+    ' patient (P) and account (A) alerts, and showing them always.
+    mmShowAlertsChart = mmAlertsPChartInd
+    mmShowAlertsAccountFromChart = mmAlertsARespChartInd
+    mmShowAlertsEncounter = mmAlertsPVisitInd
+    mmShowAlertsAccountFromEncounter = mmAlertsARespVisitInd
+    mmShowAlertsAccount = mmAlertsPAccountInd
+    mmShowAlertsAccountFromAccount = mmAlertsAAccountInd
+    mmTaskAlertsFromChart = mmAlertsPTaskInd
+    mmShowTaskAlertsChart = mmAlertsPTaskInd
+    mmTaskAlertsFromAccount = mmAlertsATaskInd
+    mmTaskAlertsFromAppointment = mmAlertsPApptInd
+    mmAppointmentAlertsChart = mmAlertsPSysRefSchedulingSystem
+    mmAlwaysDisplayAlerts = mmAlertsShowContinuousInd
+    ' A user's choice to see a source's alerts only once a session (115 SessionAlerts).
+    mmUserShowAlertsOnceInSession = 1025
 
 End Enum

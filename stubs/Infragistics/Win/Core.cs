@@ -23,13 +23,19 @@ namespace Infragistics.Win
     public enum UIElementBorderStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised, InsetSoft, RaisedSoft, Rounded1, Rounded4, Etched }
     public enum ButtonDisplayStyle { Always, OnMouseEnter, OnMouseEnterAndFocus, Never }
 
+    /// <summary>
+    /// The steps of drawing one element, each offered to the draw filter (a filter that returns True
+    /// on a Before step takes that step over). Numbered as the callers' draw filters test them.
+    /// </summary>
     [Flags]
     public enum DrawPhase
     {
         None = 0,
-        BeforeDrawElement = 1, BeforeDrawBackColor = 2, AfterDrawBackColor = 4, BeforeDrawImageBackground = 8,
-        AfterDrawImageBackground = 16, BeforeDrawBorders = 32, AfterDrawBorders = 64, BeforeDrawForeground = 128,
-        AfterDrawForeground = 256, BeforeDrawChildElements = 512, AfterDrawChildElements = 1024, AfterDrawElement = 2048,
+        BeforeDrawElement = 1, BeforeDrawImageBackground = 2, AfterDrawImageBackground = 4, BeforeDrawBackColor = 8,
+        AfterDrawBackColor = 16, BeforeDrawForeground = 32, AfterDrawForeground = 64, BeforeDrawTheme = 128,
+        AfterDrawTheme = 256, BeforeDrawImage = 512, AfterDrawImage = 1024, BeforeDrawChildElements = 2048,
+        AfterDrawChildElements = 4096, AfterDrawElement = 8192, AfterDrawBorders = 16384, BeforeDrawFocus = 32768,
+        BeforeDrawBorders = 65536, AfterDrawFocus = 131072,
     }
 
     public struct DefaultableInteger
@@ -44,9 +50,15 @@ namespace Infragistics.Win
         public DefaultableBoolean Bold { get; set; }
         public DefaultableBoolean Italic { get; set; }
         public DefaultableBoolean Underline { get; set; }
+        public DefaultableBoolean Strikeout { get; set; }
         public string Name { get; set; }
         public float SizeInPoints { get; set; }
         public string BoldAsString { get => Bold == DefaultableBoolean.Default ? "Default" : Bold.ToString(); set => Bold = (DefaultableBoolean)Enum.Parse(typeof(DefaultableBoolean), value, true); }
+        public string UnderlineAsString { get => Underline.ToString(); set => Underline = (DefaultableBoolean)Enum.Parse(typeof(DefaultableBoolean), value, true); }
+        /// <summary>True once any setting differs from its default.</summary>
+        public bool ShouldSerialize() => Bold != DefaultableBoolean.Default || Italic != DefaultableBoolean.Default || Underline != DefaultableBoolean.Default || Strikeout != DefaultableBoolean.Default || !string.IsNullOrEmpty(Name) || SizeInPoints > 0;
+
+        internal FontData MemberwiseCloneData() => (FontData)MemberwiseClone();
 
         /// <summary>The font this data gives over a base font.</summary>
         public Font Apply(Font baseFont)
@@ -54,16 +66,26 @@ namespace Infragistics.Win
             if (baseFont == null) return null;
             var style = baseFont.Style;
             if (Bold == DefaultableBoolean.True) style |= FontStyle.Bold; else if (Bold == DefaultableBoolean.False) style &= ~FontStyle.Bold;
-            if (Italic == DefaultableBoolean.True) style |= FontStyle.Italic;
-            if (Underline == DefaultableBoolean.True) style |= FontStyle.Underline;
+            if (Italic == DefaultableBoolean.True) style |= FontStyle.Italic; else if (Italic == DefaultableBoolean.False) style &= ~FontStyle.Italic;
+            if (Underline == DefaultableBoolean.True) style |= FontStyle.Underline; else if (Underline == DefaultableBoolean.False) style &= ~FontStyle.Underline;
+            if (Strikeout == DefaultableBoolean.True) style |= FontStyle.Strikeout; else if (Strikeout == DefaultableBoolean.False) style &= ~FontStyle.Strikeout;
             var name = string.IsNullOrEmpty(Name) ? baseFont.FontFamily.Name : Name;
             var size = SizeInPoints > 0 ? SizeInPoints : baseFont.SizeInPoints;
             return style == baseFont.Style && name == baseFont.FontFamily.Name && size == baseFont.SizeInPoints ? baseFont : new Font(name, size, style);
         }
     }
 
+    /// <summary>The border settings every kind of appearance has.</summary>
+    public abstract class AppearanceBase
+    {
+        public Color BorderColor { get; set; } = Color.Empty;
+        public Color BorderColor2 { get; set; } = Color.Empty;
+        public Color BorderColor3DBase { get; set; } = Color.Empty;
+        public Alpha BorderAlpha { get; set; }
+    }
+
     /// <summary>A set of colours, font and image that an element draws with.</summary>
-    public class Appearance : ICloneable
+    public class Appearance : AppearanceBase, ICloneable
     {
         public Appearance() { }
         public Appearance(string key) { Key = key; }
@@ -73,10 +95,11 @@ namespace Infragistics.Win
         public Color BackColorDisabled { get; set; } = Color.Empty;
         public Color ForeColor { get; set; } = Color.Empty;
         public Color ForeColorDisabled { get; set; } = Color.Empty;
-        public Color BorderColor { get; set; } = Color.Empty;
-        public Color BorderColor3DBase { get; set; } = Color.Empty;
+        /// <summary>The colour a grid cell's text area is filled with where the list box's draw filter paints it.</summary>
+        public Color BackColorDisabled2 { get; set; } = Color.Empty;
         public Alpha BackColorAlpha { get; set; }
-        public Alpha BorderAlpha { get; set; }
+        public Alpha ImageAlpha { get; set; }
+        public object Tag { get; set; }
         public short AlphaLevel { get; set; }
         public GradientStyle BackGradientStyle { get; set; }
         public GradientAlignment BackGradientAlignment { get; set; }
@@ -91,8 +114,9 @@ namespace Infragistics.Win
         public object Image { get; set; }
         public Image ImageBackground { get; set; }
         public Cursor Cursor { get; set; }
-        public FontData FontData { get; } = new FontData();
-        public object Clone() => MemberwiseClone();
+        public FontData FontData { get; private set; } = new FontData();
+        public bool HasFontData => FontData.ShouldSerialize();
+        public object Clone() { var a = (Appearance)MemberwiseClone(); a.FontData = (FontData)FontData.MemberwiseCloneData(); return a; }
 
         internal Color Back(Color fallback) => BackColor.IsEmpty ? fallback : BackColor;
         internal Color Fore(Color fallback) => ForeColor.IsEmpty ? fallback : ForeColor;
@@ -104,7 +128,24 @@ namespace Infragistics.Win
         public Appearance Add(string key) { var a = new Appearance(key); Add(a); return a; }
     }
 
-    public class UIElementsCollection : List<UIElement> { }
+    /// <summary>The children of an element, in drawing order.</summary>
+    public class UIElementsCollection : List<UIElement>
+    {
+        /// <summary>Walks a copy of the children, so an element may be removed while walking.</summary>
+        public new UIElementEnumerator GetEnumerator() => new UIElementEnumerator(ToArray());
+
+        public class UIElementEnumerator : IEnumerator<UIElement>
+        {
+            private readonly UIElement[] items;
+            private int index = -1;
+            internal UIElementEnumerator(UIElement[] items) { this.items = items; }
+            public UIElement Current => items[index];
+            object System.Collections.IEnumerator.Current => Current;
+            public bool MoveNext() => ++index < items.Length;
+            public void Reset() { index = -1; }
+            public void Dispose() { }
+        }
+    }
 
     /// <summary>One rectangle of a control's drawing (a tab, a day, a cell...), with its children.</summary>
     public class UIElement
@@ -119,6 +160,11 @@ namespace Infragistics.Win
         public virtual object Owner => Parent?.Owner;
         public bool Enabled { get; set; } = true;
         public Appearance Appearance { get; set; }
+        /// <summary>The sides whose border is drawn.</summary>
+        public Border3DSide BorderSides { get; set; } = Border3DSide.All;
+        /// <summary>The border drawn round the element (None draws no border line).</summary>
+        public virtual UIElementBorderStyle BorderStyle { get; set; } = UIElementBorderStyle.Default;
+        internal bool ChildrenCreated;
 
         public T AddChild<T>(T child) where T : UIElement { child.Parent = this; ChildElements.Add(child); return child; }
 
@@ -154,6 +200,44 @@ namespace Infragistics.Win
             return null;
         }
 
+        /// <summary>The nearest element above this one of a type (or of a type derived from it).</summary>
+        public UIElement GetAncestor(Type type)
+        {
+            for (var e = Parent; e != null; e = e.Parent) if (type.IsInstanceOfType(e)) return e;
+            return null;
+        }
+
+        /// <summary>The first element below this one (depth first) of a type.</summary>
+        public UIElement GetDescendant(Type type)
+        {
+            foreach (var c in ChildElements)
+            {
+                if (type.IsInstanceOfType(c)) return c;
+                var d = c.GetDescendant(type);
+                if (d != null) return d;
+            }
+            return null;
+        }
+
+        /// <summary>The first element below this one of a type whose context is the given object.</summary>
+        public UIElement GetDescendant(Type type, object context)
+        {
+            foreach (var c in ChildElements)
+            {
+                if (type.IsInstanceOfType(c) && Equals(c.PrimaryContext, context)) return c;
+                var d = c.GetDescendant(type, context);
+                if (d != null) return d;
+            }
+            return null;
+        }
+
+        /// <summary>Takes the element out of its parent's children.</summary>
+        public virtual void Dispose()
+        {
+            Parent?.ChildElements.Remove(this);
+            foreach (var c in ChildElements.ToArray()) c.Dispose();
+        }
+
         public void Invalidate() { Control?.Invalidate(Rect); }
 
         /// <summary>Draws the element and its children, giving the draw filter each phase it asks for.</summary>
@@ -165,10 +249,18 @@ namespace Infragistics.Win
             if (Phase(DrawPhase.BeforeDrawElement)) return;
             if (!Phase(DrawPhase.BeforeDrawBackColor)) DrawBackColor(ref p);
             Phase(DrawPhase.AfterDrawBackColor);
+            Phase(DrawPhase.BeforeDrawImageBackground);
+            Phase(DrawPhase.AfterDrawImageBackground);
+            Phase(DrawPhase.BeforeDrawTheme);
+            Phase(DrawPhase.AfterDrawTheme);
+            if (!Phase(DrawPhase.BeforeDrawImage)) DrawImage(ref p);
+            Phase(DrawPhase.AfterDrawImage);
             if (!Phase(DrawPhase.BeforeDrawBorders)) DrawBorders(ref p);
             Phase(DrawPhase.AfterDrawBorders);
             if (!Phase(DrawPhase.BeforeDrawForeground)) DrawForeground(ref p);
             Phase(DrawPhase.AfterDrawForeground);
+            if (!Phase(DrawPhase.BeforeDrawFocus)) DrawFocus(ref p);
+            Phase(DrawPhase.AfterDrawFocus);
             if (!Phase(DrawPhase.BeforeDrawChildElements))
                 foreach (var c in ChildElements.ToArray()) c.Draw(g, filter, font);
             Phase(DrawPhase.AfterDrawChildElements);
@@ -181,10 +273,12 @@ namespace Infragistics.Win
         }
         protected virtual void DrawBorders(ref UIElementDrawParams p)
         {
-            if (Appearance != null && !Appearance.BorderColor.IsEmpty && Appearance.BorderColor.A > 0)
-                using (var pen = new Pen(Appearance.BorderColor)) p.Graphics.DrawRectangle(pen, Rect.X, Rect.Y, Rect.Width - 1, Rect.Height - 1);
+            if (BorderStyle != UIElementBorderStyle.None && Appearance != null && !Appearance.BorderColor.IsEmpty && Appearance.BorderColor.A > 0 && Appearance.BorderAlpha != Alpha.Transparent)
+                p.DrawBorders(BorderStyle == UIElementBorderStyle.Default ? UIElementBorderStyle.Solid : BorderStyle, BorderSides, Rect);
         }
+        protected virtual void DrawImage(ref UIElementDrawParams p) { }
         protected virtual void DrawForeground(ref UIElementDrawParams p) { }
+        protected virtual void DrawFocus(ref UIElementDrawParams p) { }
     }
 
     /// <summary>The root element of a control.</summary>
@@ -194,6 +288,8 @@ namespace Infragistics.Win
         public ControlUIElementBase(Control control) : base(null) { this.control = control; }
         public override Control Control => control;
         public override object Owner => control;
+        /// <summary>The element the mouse last moved into.</summary>
+        public UIElement LastElementEntered => (control as UltraControlBase)?.HotElement;
     }
 
     public class TextUIElement : UIElement
@@ -216,7 +312,33 @@ namespace Infragistics.Win
     {
         public ImageUIElement(UIElement parent, Image image) : base(parent) { Image = image; }
         public Image Image { get; set; }
-        protected override void DrawForeground(ref UIElementDrawParams p) { if (Image != null) p.Graphics.DrawImage(Image, Rect); }
+        protected override void DrawImage(ref UIElementDrawParams p) { if (Image != null) p.DrawImage(Image, Rect, true, null, false); }
+    }
+
+    /// <summary>A check box drawn inside another element; a click turns it over and raises ElementClick.</summary>
+    public class CheckBoxUIElement : UIElement
+    {
+        public CheckBoxUIElement(UIElement parent) : base(parent) { }
+        public CheckState CheckState { get; set; }
+        public Size CheckSize => new Size(13, 13);
+        public event UIElementEventHandler ElementClick;
+
+        /// <summary>Unchecked and indeterminate become checked, checked becomes unchecked.</summary>
+        internal void Click()
+        {
+            if (!Enabled) return;
+            CheckState = CheckState == CheckState.Checked ? CheckState.Unchecked : CheckState.Checked;
+            ElementClick?.Invoke(this, new UIElementEventArgs(this));
+            Invalidate();
+        }
+
+        protected override void DrawForeground(ref UIElementDrawParams p)
+        {
+            var state = CheckState == CheckState.Checked ? System.Windows.Forms.ButtonState.Checked : System.Windows.Forms.ButtonState.Normal;
+            if (CheckState == CheckState.Indeterminate) state |= System.Windows.Forms.ButtonState.Checked | System.Windows.Forms.ButtonState.Inactive;
+            if (!Enabled) state |= System.Windows.Forms.ButtonState.Inactive;
+            ControlPaint.DrawCheckBox(p.Graphics, Rect, state);
+        }
     }
 
     [Flags]
@@ -243,6 +365,49 @@ namespace Infragistics.Win
         public Graphics Graphics { get; }
         public Font Font { get; }
         public Appearance AppearanceData => Element.Appearance ?? new Appearance();
+
+        /// <summary>Draws the given sides of a border in a style, in the element's border colour (grey where none is set).</summary>
+        public void DrawBorders(UIElementBorderStyle borderStyle, Border3DSide sides, Rectangle rect)
+        {
+            if (borderStyle == UIElementBorderStyle.None || rect.Width <= 0 || rect.Height <= 0) return;
+            var color = Element?.Appearance != null && !Element.Appearance.BorderColor.IsEmpty ? Element.Appearance.BorderColor : SystemColors.ControlDark;
+            switch (borderStyle)
+            {
+                case UIElementBorderStyle.Inset: case UIElementBorderStyle.InsetSoft:
+                    ControlPaint.DrawBorder3D(Graphics, rect, Border3DStyle.SunkenOuter, sides); return;
+                case UIElementBorderStyle.Raised: case UIElementBorderStyle.RaisedSoft:
+                    ControlPaint.DrawBorder3D(Graphics, rect, Border3DStyle.RaisedInner, sides); return;
+            }
+            using (var pen = new Pen(color))
+            {
+                if (borderStyle == UIElementBorderStyle.Dotted) pen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot;
+                else if (borderStyle == UIElementBorderStyle.Dashed) pen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash;
+                int r = rect.Right - 1, b = rect.Bottom - 1;
+                if ((sides & Border3DSide.Left) != 0) Graphics.DrawLine(pen, rect.X, rect.Y, rect.X, b);
+                if ((sides & Border3DSide.Top) != 0) Graphics.DrawLine(pen, rect.X, rect.Y, r, rect.Y);
+                if ((sides & Border3DSide.Right) != 0) Graphics.DrawLine(pen, r, rect.Y, r, b);
+                if ((sides & Border3DSide.Bottom) != 0) Graphics.DrawLine(pen, rect.X, b, r, b);
+            }
+        }
+
+        /// <summary>Draws an image into a rectangle (keeping its proportions when asked), clipped to the element, greyed where it is disabled.</summary>
+        public void DrawImage(Image image, Rectangle imageRect, bool preserveAspectRatio, System.Drawing.Imaging.ImageAttributes imageAttributes, bool drawDisabled)
+        {
+            if (image == null || imageRect.Width <= 0 || imageRect.Height <= 0) return;
+            var target = imageRect;
+            if (preserveAspectRatio && image.Width > 0 && image.Height > 0)
+            {
+                float scale = Math.Min(1f, Math.Min(imageRect.Width / (float)image.Width, imageRect.Height / (float)image.Height));
+                int w = (int)(image.Width * scale), h = (int)(image.Height * scale);
+                target = new Rectangle(imageRect.X + (imageRect.Width - w) / 2, imageRect.Y + (imageRect.Height - h) / 2, w, h);
+            }
+            var state = Graphics.Save();
+            if (Element != null) Graphics.IntersectClip(Element.ClipRect);
+            if (drawDisabled && Element != null && !Element.Enabled) ControlPaint.DrawImageDisabled(Graphics, image, target.X, target.Y, Color.Transparent);
+            else if (imageAttributes != null) Graphics.DrawImage(image, target, 0, 0, image.Width, image.Height, GraphicsUnit.Pixel, imageAttributes);
+            else Graphics.DrawImage(image, target);
+            Graphics.Restore(state);
+        }
     }
 
     public interface IUIElementDrawFilter
@@ -315,13 +480,21 @@ namespace Infragistics.Win
         /// <summary>The root element of the tree (a plain control element unless the control has its own).</summary>
         protected virtual ControlUIElementBase CreateRootElement() => new ControlUIElementBase(this);
 
+        /// <summary>
+        /// Creates an element's children (asking the creation filter before and after); an element a
+        /// filter adds afterwards gets its own children too, as each element does before it is drawn.
+        /// </summary>
         private void Create(UIElement element)
         {
+            element.ChildrenCreated = true;
             if (CreationFilter != null && CreationFilter.BeforeCreateChildElements(element)) return;
             if (element.ChildElements.Count == 0) CreateChildElements(element);
-            foreach (var c in element.ChildElements.ToArray()) Create(c);
+            foreach (var c in element.ChildElements.ToArray()) if (!c.ChildrenCreated) Create(c);
             CreationFilter?.AfterCreateChildElements(element);
+            foreach (var c in element.ChildElements.ToArray()) if (!c.ChildrenCreated) Create(c);
         }
+
+        internal UIElement HotElement => hot;
 
         /// <summary>Adds the children of one element (nothing for leaves).</summary>
         protected abstract void CreateChildElements(UIElement parent);

@@ -82,7 +82,7 @@ namespace Infragistics.Win.UltraWinGrid
     public delegate void CellEventHandler(object sender, CellEventArgs e);
 
     /// <summary>Settings a layout gives every band's rows, cells and headers.</summary>
-    public class UltraGridOverride
+    public partial class UltraGridOverride
     {
         public Appearance ActiveCellAppearance { get; set; } = new Appearance();
         public Appearance ActiveRowAppearance { get; set; } = new Appearance();
@@ -121,12 +121,10 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance CellButtonAppearance { get; set; } = new Appearance();
         public Appearance DataErrorRowAppearance { get; set; } = new Appearance();
         public Appearance DataErrorRowSelectorAppearance { get; set; } = new Appearance();
-        public Appearance EditCellAppearance { get; set; } = new Appearance();
         public Appearance FixedHeaderAppearance { get; set; } = new Appearance();
         public Appearance GroupByColumnAppearance { get; set; } = new Appearance();
         public Appearance GroupByColumnHeaderAppearance { get; set; } = new Appearance();
         public Appearance RowSelectorAppearance { get; set; } = new Appearance();
-        public Appearance SelectedCellAppearance { get; set; } = new Appearance();
     }
 
     public class GroupByBox
@@ -148,16 +146,8 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Hidden { get; set; } = true;
     }
 
-    /// <summary>The part of the grid that scrolls its rows.</summary>
-    public class RowScrollRegion
-    {
-        private readonly UltraGridBase grid;
-        internal RowScrollRegion(UltraGridBase grid) { this.grid = grid; }
-        public Rectangle Rect => grid.ClientRectangle;
-    }
-
     /// <summary>The settings and bands of one grid.</summary>
-    public class UltraGridLayout
+    public partial class UltraGridLayout
     {
         private readonly UltraGridBase grid;
         internal UltraGridLayout(UltraGridBase grid) { this.grid = grid; Bands = new BandsCollection(this); }
@@ -231,32 +221,41 @@ namespace Infragistics.Win.UltraWinGrid
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
-    public class ColumnHeader
+    public partial class ColumnHeader : HeaderBase
     {
         internal ColumnHeader(UltraGridColumn column) { Column = column; }
         public UltraGridColumn Column { get; }
-        public string Caption { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public int VisiblePosition { get; set; }
     }
 
-    public class HeaderBase
+    public partial class HeaderBase : GridItemBase
     {
         public string Caption { get; set; }
     }
 
-    public class UltraGridColumn
+    public partial class UltraGridColumn
     {
         internal UltraGridColumn(UltraGridBand band, string key, Type dataType, bool bound)
         {
-            Band = band; Key = key; DataType = dataType ?? typeof(object); IsBound = bound;
+            Band = band; this.key = key; DataType = dataType ?? typeof(object); IsBound = bound;
             Header = new ColumnHeader(this) { Caption = key };
         }
         /// <summary>A column laid out at design time, before it belongs to a band.</summary>
         public UltraGridColumn(string key) : this(null, key, null, false) { }
         public UltraGridColumn(string key, int visiblePosition) : this(null, key, null, false) { Header.VisiblePosition = visiblePosition; }
         public UltraGridBand Band { get; internal set; }
-        public string Key { get; }
+        private string key;
+        /// <summary>The column's name; a bound column's key is its data field and stays.</summary>
+        public string Key
+        {
+            get => key;
+            set
+            {
+                if (IsBound && !string.IsNullOrEmpty(key) && value != key) throw new NotSupportedException("The key of a bound column is its data field.");
+                key = value;
+            }
+        }
         public Type DataType { get; set; }
         public RowLayoutColumnInfo RowLayoutColumnInfo { get; } = new RowLayoutColumnInfo();
         public ColumnStyle Style { get; set; }
@@ -317,7 +316,7 @@ namespace Infragistics.Win.UltraWinGrid
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
-    public class SortedColumnsCollection : IEnumerable<UltraGridColumn>
+    public partial class SortedColumnsCollection : IEnumerable<UltraGridColumn>
     {
         private readonly UltraGridBand band;
         internal readonly List<UltraGridColumn> List = new List<UltraGridColumn>();
@@ -344,7 +343,7 @@ namespace Infragistics.Win.UltraWinGrid
     }
 
     /// <summary>One level of the data: its columns, settings and the rows read from it.</summary>
-    public class UltraGridBand
+    public partial class UltraGridBand
     {
         internal BandBinding Binding;
         internal readonly Dictionary<object, UltraGridRow> RowCache = new Dictionary<object, UltraGridRow>();
@@ -371,7 +370,17 @@ namespace Infragistics.Win.UltraWinGrid
         public int Index => Layout.Bands.List.IndexOf(this);
         public ColumnsCollection Columns { get; }
         public SortedColumnsCollection SortedColumns { get; }
-        public bool ColHeadersVisible { get; set; } = true;
+        private bool colHeadersVisible = true;
+        public bool ColHeadersVisible
+        {
+            get => colHeadersVisible;
+            set
+            {
+                if (value == colHeadersVisible) return;
+                colHeadersVisible = value;
+                Layout?.Grid.OnPropertyChanged(new PropChangeInfo(PropertyIds.ColumnHeadersVisible));
+            }
+        }
         public bool HeaderVisible { get; set; }
         public bool Hidden { get; set; }
         public int Indentation { get; set; } = -1;
@@ -394,7 +403,7 @@ namespace Infragistics.Win.UltraWinGrid
             var rows = parent == null ? grid.Rows : parent.ChildBands.List.First(c => c.Band == this).Rows;
             var row = rows.Ensure().FirstOrDefault(r => Equals(Binding.Identity(r.ListObject), Binding.Identity(item)));
             if (parent != null) parent.Expanded = true;
-            if (row != null) row.Activate();
+            if (row != null) { grid.OnAfterRowInsert(row); row.Activate(); }
             return row;
         }
         internal int Depth => ParentBand == null ? 0 : ParentBand.Depth + 1;
@@ -434,7 +443,7 @@ namespace Infragistics.Win.UltraWinGrid
     /// The rows of one band under one parent (or the top band), read again from the data whenever it
     /// has changed. A row keeps its object (and so its selection, settings and Tag) while its data row stays.
     /// </summary>
-    public class RowsCollection : IEnumerable
+    public partial class RowsCollection : IEnumerable
     {
         private readonly UltraGridBase grid;
         private readonly UltraGridRow parentRow;
@@ -493,6 +502,7 @@ namespace Infragistics.Win.UltraWinGrid
                 row.ParentCollection = this;
                 rows.Add(row);
             }
+            rows = ApplyMoves(rows);
             if (band.SortedColumns.Count > 0)
             {
                 var keys = band.SortedColumns.List.ToList();
@@ -548,7 +558,7 @@ namespace Infragistics.Win.UltraWinGrid
     }
 
     /// <summary>One row of data in the grid.</summary>
-    public class UltraGridRow
+    public partial class UltraGridRow
     {
         private readonly UltraGridBase grid;
         private CellsCollection cells;
@@ -570,11 +580,26 @@ namespace Infragistics.Win.UltraWinGrid
         public int ListIndex => Index;
         public bool IsDataRow => true;
         public object Tag { get; set; }
-        public bool Expanded { get; set; }
+        private bool expanded;
+        /// <summary>Shows or hides the row's child rows, raising the grid's expand and collapse events.</summary>
+        public bool Expanded
+        {
+            get => expanded;
+            set
+            {
+                if (value == expanded) return;
+                expanded = value;
+                grid.RowExpandedChanged(this);
+            }
+        }
         public bool Hidden { get; set; }
         public Activation Activation { get; set; }
         public ShowExpansionIndicator ExpansionIndicator { get; set; }
-        public int Height { get; set; } = 18;
+        private int height = 18;
+        /// <summary>The row's height; one set here stays until set again, else the grid's row height is used.</summary>
+        public int Height { get => height; set { height = value; HeightSet = true; grid.Invalidate(); } }
+        internal bool HeightSet;
+        internal void LayoutHeight(int value) { height = value; }
         public Appearance Appearance { get => appearance ?? (appearance = new Appearance()); set => appearance = value; }
         internal bool HasAppearance => appearance != null;
         public CellsCollection Cells => cells ?? (cells = new CellsCollection(this));
@@ -684,7 +709,7 @@ namespace Infragistics.Win.UltraWinGrid
     }
 
     /// <summary>One value of a row: read from and written back to the bound data.</summary>
-    public class UltraGridCell
+    public partial class UltraGridCell
     {
         private object unboundValue;
         private Appearance appearance;
@@ -698,15 +723,17 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance Appearance { get => appearance ?? (appearance = new Appearance()); set => appearance = value; }
         internal bool HasAppearance => appearance != null;
 
+        /// <summary>The cell's value; setting it raises the grid's BeforeCellUpdate (which may cancel) and AfterCellUpdate.</summary>
         public object Value
         {
             get => Column.IsBound ? Row.Band.Binding.GetValue(Row.ListObject, Column.Key) : unboundValue;
             set
             {
+                if (!Row.Grid.OnBeforeCellUpdate(this, value)) return;
                 if (Column.IsBound) Row.Band.Binding.SetValue(Row.ListObject, Column.Key, value);
                 else unboundValue = value;
                 Row.Grid.Invalidate();
-                (Row.Grid as UltraGrid)?.OnAfterCellUpdate(this);
+                Row.Grid.OnAfterCellUpdate(this);
             }
         }
 
@@ -771,31 +798,34 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridLayout Layout => UltraControl.DisplayLayout;
     }
 
-    public class HeaderUIElement : UIElement
+    public partial class HeaderUIElement : UIElement
     {
         public HeaderUIElement(UIElement parent) : base(parent) { }
         public HeaderBase Header => PrimaryContext as HeaderBase;
         internal string Caption;
         protected override void DrawBackColor(ref UIElementDrawParams p) { ControlPaint.DrawButton(p.Graphics, Rect, System.Windows.Forms.ButtonState.Normal); }
+        /// <summary>A header with a text element draws its caption through it; one without draws the caption itself.</summary>
         protected override void DrawForeground(ref UIElementDrawParams p)
         {
-            TextRenderer.DrawText(p.Graphics, Caption ?? "", p.Font, Rectangle.Inflate(Rect, -2, 0), SystemColors.ControlText, TextFormatFlags.VerticalCenter | TextFormatFlags.Left | TextFormatFlags.EndEllipsis);
+            if (ChildElements.Any(c => c is TextUIElement)) return;
+            TextRenderer.DrawText(p.Graphics, Caption ?? (Header?.Caption) ?? "", p.Font, Rectangle.Inflate(Rect, -2, 0), SystemColors.ControlText, TextFormatFlags.VerticalCenter | TextFormatFlags.Left | TextFormatFlags.EndEllipsis);
         }
     }
 
-    public class RowUIElement : UIElement
+    public partial class RowUIElement : UIElement
     {
         internal RowUIElement(UIElement parent, UltraGridRow row) : base(parent) { Row = row; PrimaryContext = row; }
         public UltraGridRow Row { get; }
     }
 
-    public class CellUIElement : UIElement
+    public partial class CellUIElement : UIElement
     {
         internal CellUIElement(UIElement parent, UltraGridCell cell) : base(parent) { Cell = cell; PrimaryContext = cell; }
         public UltraGridCell Cell { get; }
         protected override void DrawForeground(ref UIElementDrawParams p)
         {
             var cell = Cell;
+            if (cell.OwnHidden) return;
             var fore = Appearance?.ForeColor ?? Color.Empty;
             if (fore.IsEmpty) fore = SystemColors.WindowText;
             var r = Rect;
@@ -804,21 +834,22 @@ namespace Infragistics.Win.UltraWinGrid
                 p.Graphics.DrawImage(img, new Rectangle(r.X + 1, r.Y + (r.Height - Math.Min(16, r.Height)) / 2, Math.Min(16, r.Height), Math.Min(16, r.Height)));
                 r = new Rectangle(r.X + 18, r.Y, Math.Max(0, r.Width - 18), r.Height);
             }
-            if (cell.Column.DataType == typeof(bool))
+            if (cell.Column.DataType == typeof(bool) || cell.Column.Style == ColumnStyle.CheckBox)
             {
                 var v = cell.Value;
-                bool on = v is bool b && b;
+                bool on = v is bool b && b || v is string str && bool.TryParse(str, out var sb) && sb;
                 int s = Math.Min(13, r.Height - 2);
                 ControlPaint.DrawCheckBox(p.Graphics, new Rectangle(r.X + (r.Width - s) / 2, r.Y + (r.Height - s) / 2, s, s), on ? System.Windows.Forms.ButtonState.Checked : System.Windows.Forms.ButtonState.Normal);
                 return;
             }
+            if (ChildElements.Any(c => c is EditorWithTextUIElement)) return;
             var align = cell.Column.CellAppearance.TextHAlign == HAlign.Right ? TextFormatFlags.Right : cell.Column.CellAppearance.TextHAlign == HAlign.Center ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left;
             TextRenderer.DrawText(p.Graphics, cell.Text, p.Font, Rectangle.Inflate(r, -2, 0), fore, align | TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix);
         }
     }
 
     /// <summary>Lays a grid's visible rows and columns out as header, row and cell elements.</summary>
-    internal static class GridElements
+    internal static partial class GridElements
     {
         internal static UltraGridColumn FirstVisible(UltraGridBand band) => band.Columns.FirstOrDefault(c => !c.Hidden);
 
@@ -899,7 +930,7 @@ namespace Infragistics.Win.UltraWinGrid
     /// What the grid and the combo share: the bound data read into bands and rows, the layout, the
     /// active row and the selection, drawn as header, row and cell elements.
     /// </summary>
-    public abstract class UltraGridBase : UltraControlBase
+    public abstract partial class UltraGridBase : UltraControlBase
     {
         private object dataSource;
         private string dataMember = "";
@@ -938,6 +969,7 @@ namespace Infragistics.Win.UltraWinGrid
             Watch();
             schemaVersion++;
             DataChanged();
+            if (binding != null && this is UltraGrid g && EventManager.AllEventsEnabled) g.RaiseInitializeLayout(new InitializeLayoutEventArgs(DisplayLayout));
         }
 
         private void Watch()
@@ -985,7 +1017,7 @@ namespace Infragistics.Win.UltraWinGrid
         }
 
         /// <summary>Marks the rows to be read again on next use.</summary>
-        internal void DataChanged() { Version++; Invalidate(); }
+        internal void DataChanged() { Version++; if (!SyncSuspended) Invalidate(); }
 
         /// <summary>Brings the bands and their bound columns in line with the data's tables, columns and relations.</summary>
         internal void SyncBands()
@@ -1056,6 +1088,7 @@ namespace Infragistics.Win.UltraWinGrid
             Over(o.RowAppearance);
             if (row.HasAppearance) Over(row.Appearance);
             if (row == HotRow) Over(o.HotTrackRowAppearance);
+            if (o.HasRowAlternateAppearance && row.Index % 2 == 1 && !(row.HasAppearance && !row.Appearance.BackColor.IsEmpty)) a.BackColor = o.RowAlternateAppearance.BackColor;
             if (row.Selected) { a.BackColor = SystemColors.Highlight; a.ForeColor = SystemColors.HighlightText; Over(o.SelectedRowAppearance); }
             if (row == ActiveRowInternal) Over(o.ActiveRowAppearance);
             if (row.Activation == Activation.Disabled) a.ForeColor = SystemColors.GrayText;
@@ -1066,10 +1099,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         protected override ControlUIElementBase CreateRootElement() => new UltraGridUIElement(this, this);
 
-        protected override void CreateChildElements(UIElement parent)
-        {
-            if (parent is UltraGridUIElement) GridElements.AddRows(this, parent, TopIndex);
-        }
+        protected override void CreateChildElements(UIElement parent) { GridElements.Build(this, parent); }
 
         /// <summary>The row drawn at a point of the control, if any.</summary>
         internal UltraGridRow RowAt(Point pt) => (UIElement.ElementFromPoint(pt)?.GetContext(typeof(UltraGridRow)) as UltraGridRow)
@@ -1100,7 +1130,7 @@ namespace Infragistics.Win.UltraWinGrid
     }
 
     /// <summary>The grid: rows shown in the control, an active row and cell, and selected rows.</summary>
-    public class UltraGrid : UltraGridBase
+    public partial class UltraGrid : UltraGridBase
     {
         private UltraGridCell activeCell;
 
@@ -1113,29 +1143,13 @@ namespace Infragistics.Win.UltraWinGrid
         public event CellEventHandler AfterCellUpdate;
         public event BeforeRowsDeletedEventHandler BeforeRowsDeleted;
         public LayoutsCollection Layouts { get; } = new LayoutsCollection();
-        internal void OnAfterCellUpdate(UltraGridCell cell) => AfterCellUpdate?.Invoke(this, new CellEventArgs(cell));
         internal void OnBeforeRowsDeleted(BeforeRowsDeletedEventArgs e) => BeforeRowsDeleted?.Invoke(this, e);
-
-        /// <summary>Edit mode and drop-downs: the active cell is the one being edited; there is no drop-down to toggle.</summary>
-        public bool PerformAction(UltraGridAction action)
-        {
-            switch (action)
-            {
-                case UltraGridAction.EnterEditMode: return ActiveCell != null;
-                case UltraGridAction.ExitEditMode: return true;
-                default: return false;
-            }
-        }
         public event CellEventHandler ClickCellButton;
 
-        public RowScrollRegion ActiveRowScrollRegion => new RowScrollRegion(this);
+        public RowScrollRegion ActiveRowScrollRegion => DisplayLayout.RowScrollRegions[0];
 
         /// <summary>The row shown at a place among the rows shown, or Nothing.</summary>
-        public UltraGridRow GetRowAtVisibleIndex(int index)
-        {
-            var shown = GridElements.Displayed(Rows).ToList();
-            return index >= 0 && index < shown.Count ? shown[index] : null;
-        }
+        public UltraGridRow GetRowAtVisibleIndex(int index) => Rows.GetRowAtVisibleIndex(index);
 
         public UltraGridRow ActiveRow
         {
@@ -1143,12 +1157,20 @@ namespace Infragistics.Win.UltraWinGrid
             set => ActivateRow(value);
         }
 
+        /// <summary>The active cell; a BeforeCellActivate handler may refuse the change.</summary>
         public UltraGridCell ActiveCell
         {
             get => activeCell;
             set
             {
                 if (value == activeCell) return;
+                if (value != null && EventManager.AllEventsEnabled)
+                {
+                    var before = new CancelableCellEventArgs(value);
+                    RaiseBeforeCellActivate(before);
+                    if (before.Cancel) return;
+                }
+                if (IsInEditMode) ExitEditMode(false, true);
                 activeCell = value;
                 if (value != null)
                 {
@@ -1159,22 +1181,26 @@ namespace Infragistics.Win.UltraWinGrid
             }
         }
 
+        /// <summary>Makes a row active; a BeforeRowActivate handler sees it first.</summary>
         internal override void ActivateRow(UltraGridRow row)
         {
             if (row == ActiveRowInternal) return;
+            if (row != null && EventManager.AllEventsEnabled) RaiseBeforeRowActivate(new RowEventArgs(row));
+            if (IsInEditMode && (row == null || activeCell?.Row != row)) ExitEditMode(false, true);
             ActiveRowInternal = row;
             if (row == null || (activeCell != null && activeCell.Row != row)) activeCell = null;
-            ScrollIntoView(row);
+            if (row != null) ActiveRowScrollRegion.ScrollRowIntoView(row);
             Invalidate();
             if (row != null && EventManager.AllEventsEnabled) AfterRowActivate?.Invoke(this, EventArgs.Empty);
         }
 
         internal override void ActivateCell(UltraGridCell cell) { ActiveCell = cell; }
+        internal override UltraGridCell ActiveCellInternal => activeCell;
 
         internal override void RowRemoved(UltraGridRow row)
         {
             base.RowRemoved(row);
-            if (activeCell?.Row == row) activeCell = null;
+            if (activeCell?.Row == row) { if (IsInEditMode) ExitEditMode(true, true); activeCell = null; }
         }
 
         internal override void SelectionChanged(Type type)
@@ -1183,15 +1209,9 @@ namespace Infragistics.Win.UltraWinGrid
             if (EventManager.AllEventsEnabled) AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs(type));
         }
 
-        private void ScrollIntoView(UltraGridRow row)
+        internal void OnCellChange(UltraGridCell cell)
         {
-            if (row == null) return;
-            var shown = GridElements.Displayed(Rows).ToList();
-            int i = shown.IndexOf(row);
-            if (i < 0) return;
-            int visible = Math.Max(1, ClientSize.Height / GridElements.RowHeight(this) - (DisplayLayout.Bands.Count > 0 && DisplayLayout.Bands[0].ColHeadersVisible ? 1 : 0));
-            if (i < TopIndex) TopIndex = i;
-            else if (i >= TopIndex + visible) TopIndex = i - visible + 1;
+            if (EventManager.AllEventsEnabled) CellChange?.Invoke(this, new CellEventArgs(cell));
         }
 
         protected override bool IsInputKey(Keys keyData)
@@ -1203,42 +1223,75 @@ namespace Infragistics.Win.UltraWinGrid
             return base.IsInputKey(keyData);
         }
 
-        /// <summary>A click activates the cell and its row and selects the row; a check box cell that the click edits turns over.</summary>
+        /// <summary>
+        /// A click on a header check box turns it over; one on a sortable header sorts; one on a cell
+        /// activates the cell and its row, selects the row, and turns over a check box cell the click edits.
+        /// </summary>
         protected override void OnMouseDown(MouseEventArgs e)
         {
             Focus();
             base.OnMouseDown(e);
             if (e.Button != MouseButtons.Left) return;
-            var header = UIElement.ElementFromPoint(e.Location) as HeaderUIElement;
-            if (header != null && DisplayLayout.Override.HeaderClickAction == HeaderClickAction.SortSingle && DisplayLayout.Bands.Count > 0)
+            var hit = UIElement.ElementFromPoint(e.Location);
+            var box = hit as CheckBoxUIElement ?? hit?.GetAncestor<CheckBoxUIElement>();
+            if (box != null) { box.Click(); Invalidate(); return; }
+            var header = hit as HeaderUIElement ?? hit?.GetAncestor<HeaderUIElement>();
+            if (header != null)
             {
-                var col = DisplayLayout.Bands[0].Columns.FirstOrDefault(c => c.Header.Caption == header.Caption);
-                if (col != null)
-                {
-                    bool desc = col.SortIndicator == SortIndicator.Ascending;
-                    DisplayLayout.Bands[0].SortedColumns.List.Clear();
-                    DisplayLayout.Bands[0].SortedColumns.Add(col, desc);
-                }
+                var action = DisplayLayout.Override.HeaderClickAction;
+                if ((action == HeaderClickAction.SortSingle || action == HeaderClickAction.SortMulti) && header.Header is ColumnHeader ch)
+                    SortByHeader(ch.Column, action == HeaderClickAction.SortMulti && (ModifierKeys & Keys.Control) != 0);
                 return;
             }
             var cell = CellAt(e.Location);
             if (cell == null) return;
-            var action = DisplayLayout.Override.CellClickAction;
+            var click = DisplayLayout.Override.CellClickAction;
             if (cell.Row.Activation != Activation.Disabled)
             {
-                if (DisplayLayout.Override.SelectTypeRow != SelectType.None && (ModifierKeys & (Keys.Shift | Keys.Control)) == 0)
+                if (DisplayLayout.Override.SelectTypeRow != SelectType.None && (ModifierKeys & (Keys.Shift | Keys.Control)) == 0 && AllowSelectChange(typeof(UltraGridRow)))
                 {
                     Selected.Rows.Clear();
                     cell.Row.Selected = true;
                 }
                 ActiveCell = cell;
             }
-            bool edits = action == CellClickAction.Default || action == CellClickAction.Edit || action == CellClickAction.EditAndSelectText;
-            if (edits && cell.Column.DataType == typeof(bool) && cell.Activation == Activation.AllowEdit && cell.Row.Activation == Activation.AllowEdit && cell.Column.CellActivation == Activation.AllowEdit)
+            bool edits = click == CellClickAction.Default || click == CellClickAction.Edit || click == CellClickAction.EditAndSelectText;
+            if (edits && (cell.Column.DataType == typeof(bool) || cell.Column.Style == ColumnStyle.CheckBox) && cell.Activation == Activation.AllowEdit && cell.Row.Activation == Activation.AllowEdit && cell.Column.CellActivation == Activation.AllowEdit)
             {
-                cell.Value = !(cell.Value is bool b && b);
-                if (EventManager.AllEventsEnabled) CellChange?.Invoke(this, new CellEventArgs(cell));
+                var v = cell.Value;
+                cell.Value = !(v is bool b && b || v is string str && bool.TryParse(str, out var sb) && sb);
+                OnCellChange(cell);
             }
+            else if ((click == CellClickAction.Edit || click == CellClickAction.EditAndSelectText) && ActiveCell == cell)
+                PerformAction(UltraGridAction.EnterEditMode);
+        }
+
+        private bool AllowSelectChange(Type type)
+        {
+            if (!EventManager.AllEventsEnabled) return true;
+            var before = new BeforeSelectChangeEventArgs(type);
+            RaiseBeforeSelectChange(before);
+            return !before.Cancel;
+        }
+
+        /// <summary>Sorts band 0 on a column (ascending, or turned over when already sorted on it), asking BeforeSortChange first.</summary>
+        private void SortByHeader(UltraGridColumn col, bool keepOthers)
+        {
+            var band = col.Band;
+            bool desc = col.SortIndicator == SortIndicator.Ascending;
+            var wanted = keepOthers ? band.SortedColumns.List.Where(c => c != col).ToList() : new List<UltraGridColumn>();
+            wanted.Add(col);
+            if (EventManager.AllEventsEnabled)
+            {
+                var before = new BeforeSortChangeEventArgs(band, new SortedColumnsCollection(band, wanted));
+                RaiseBeforeSortChange(before);
+                if (before.Cancel) return;
+            }
+            foreach (var c in band.SortedColumns.List.Except(wanted)) c.SortIndicator = SortIndicator.None;
+            band.SortedColumns.List.Clear();
+            band.SortedColumns.List.AddRange(wanted.Where(c => c != col));
+            band.SortedColumns.Add(col, desc);
+            if (EventManager.AllEventsEnabled) RaiseAfterSortChange(new BandEventArgs(band));
         }
 
         /// <summary>Up and Down move the active row where the grid's handlers leave the key.</summary>
