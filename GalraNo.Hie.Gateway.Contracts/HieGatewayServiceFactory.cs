@@ -17,7 +17,21 @@ namespace GalraNo.Hie.Gateway.Contracts
             AppIdentifier = appIdentifier;
         }
 
+        public HieGatewayServiceFactory(Uri discoveryServiceUrl, string appIdentifier)
+            : this(appIdentifier)
+        {
+            Initialize(discoveryServiceUrl);
+        }
+
         public string AppIdentifier { get; private set; }
+
+        /// <summary>The gateway's discovery service, which names the addresses of its other services.</summary>
+        public Uri DiscoveryServiceUrl { get; private set; }
+
+        public void Initialize(Uri discoveryServiceUrl)
+        {
+            DiscoveryServiceUrl = discoveryServiceUrl;
+        }
 
         public IHieGatewayDiscoveryService CreateDiscoveryServiceClient(Uri discoveryServiceUrl)
         {

@@ -93,7 +93,7 @@ Partial Public Class NGCEMPI
         Dim ilResult As Integer
         ' Only a result of 1 counts as success, and only the first column of the first row is
         ' read. Any other result gives an empty URL.
-        ilResult = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asSQLData))
+        ilResult = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asSQLData, 0, 0))
         If ilResult = 1 Then
             sHIEGatewayURL = asSQLData(1, 1).ToString()
         Else
@@ -123,7 +123,7 @@ Partial Public Class NGCEMPI
                     .Where = " WHERE P.external_system_id = S.external_system_id AND P.practice_id= '" &
                         Replace(mcMisc.PracticeID, "'", "''") & "' AND P.mpi_preferred_ind = 'Y' "
                 End With
-                If mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asSQLData)) = True Then
+                If mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asSQLData, 0, 0)) = True Then
                     If asSQLData.GetUpperBound(1) = 0 Then
                         mbValidExternalSetup = False
                     Else
@@ -141,7 +141,7 @@ Partial Public Class NGCEMPI
                     .Where = " WHERE E.external_system_id = S.external_system_id AND E.enterprise_id = '" &
                         Replace(mcMisc.EnterpriseID, "'", "''") & "' AND E.mpi_preferred_ind  = 'Y' "
                 End With
-                If mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asSQLData)) = True Then
+                If mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asSQLData, 0, 0)) = True Then
                     If asSQLData.GetUpperBound(1) = 0 Then
                         mbValidExternalSetup = False
                     Else

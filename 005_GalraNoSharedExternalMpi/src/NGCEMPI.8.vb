@@ -578,4 +578,73 @@ Partial Public Class NGCEMPI
         End If
     End Sub
 
+    ''' <summary>
+    ''' Adds the person to the external index: the given name and sex with the demographics set on
+    ''' this object, under its person number. Returns the external ID the index gives the person.
+    ''' An optional system ID, when given, replaces msExtSysId for this one add.
+    ''' </summary>
+    Public Function NGMiniAdd(ByVal sFirstName As String, ByVal sLastName As String, ByVal sGender As String, ByVal sMiddleName As String, Optional ByVal sAdditionalMPISysID As String = "") As String
+
+        Dim cEMPIService As New PatientServicesProxy
+        Dim proxyUserCtx As New ProxyUserContext
+        Dim oPatient As New Patient
+        Dim method As String
+
+        cEMPIService.Connect(GetDiscoveryEMPIURL())
+
+        proxyUserCtx.EnterpriseId = mcMisc.EnterpriseID
+        proxyUserCtx.PracticeId = mcMisc.PracticeID
+        proxyUserCtx.UserId = mcMisc.User
+        If sAdditionalMPISysID = "" Then
+            proxyUserCtx.ExternalSystemId = msExtSysId
+        Else
+            proxyUserCtx.ExternalSystemId = sAdditionalMPISysID
+        End If
+
+        With oPatient
+            .InternalId = msPersonNbr
+            .FirstName = sFirstName
+            .LastName = sLastName
+            .MiddleName = sMiddleName
+            .Sex = sGender
+            If IsDate(Me.DOB) Then .Birthday = CDate(Me.DOB)
+            .SSN = Me.SSN
+            .NamePrefix = Me.Prefix
+            .NameSuffix = Me.Suffix
+            .MothersMaidenName = Me.MothersMaidenName
+            .HomePhoneNumber = Me.HomePhone
+            .HomePhoneComment = Me.HomePhoneComment
+            .SecondHomePhoneNumber = Me.SecondHomePhone
+            .SecondHomePhoneComment = Me.SecondHomePhoneComment
+            .WorkPhoneNumber = Me.WorkPhone
+            .WorkPhoneExtension = Me.WorkPhoneExt
+            .WorkPhoneComment = Me.WorkPhoneComment
+            .MobilePhoneNumber = Me.MobilePhone
+            .MobilePhoneComment = Me.MobilePhoneComment
+            .EmailAddress = Me.Email
+            .Address = New Address
+            .Address.Address1 = Me.Address1
+            .Address.Address2 = Me.Address2
+            .Address.City = Me.City
+            .Address.State = Me.State
+            .Address.ZipCode = Me.Zip
+            .Address.AddressTypeCode = Me.AddressTypeID
+            .MaritalStatus = New CodedValue With {.Code = Me.MaritalStatusCode, .Description = Me.MaritalStatus}
+            .Religion = New CodedValue With {.Code = Me.ReligionCode, .Description = Me.Religion}
+            .Ethnicity = New CodedValue With {.Code = Me.EthnicityCode, .Description = Me.Ethnicity}
+            .Church = New CodedValue With {.Code = Me.ChurchCode, .Description = Me.Church}
+            .Language = New CodedValue With {.Code = Me.LanguageCode, .Description = Me.Language}
+            .Races = New List(Of CodedValue)
+            .Races.Add(New CodedValue With {.Code = Me.RaceCode, .Description = Me.Race})
+        End With
+
+        method = "PatientService.CreatePatient"
+        LogEvent(TypeName(Me), method, "Call cQRProxy.CreatePatient")
+        oPatient = cEMPIService.CreatePatient(oPatient, proxyUserCtx)
+        LogEvent(TypeName(Me), method, "Exit cQRProxy.CreatePatient " & oPatient.ExternalId)
+
+        NGMiniAdd = oPatient.ExternalId
+
+    End Function
+
 End Class

@@ -240,6 +240,10 @@ Public Enum EventIDConstants
 	mmChartIDAccessed = mmChartAccessed
 	mmAccountIDAccessed = mmAccountAccessed
 	mmEncounterIDAccessed = mmEncounterAccessed
+	' Another version's names (005 ExternalMpi): the external MPI's changes to a person, its demographics
+	' and the MPI id the person is linked to.
+	DemographicChanged = mmEMPIUpdatedDemo
+	SigIDExternaMpiCErtClrd = mmEMPIUpdatedDemo
 	
 End Enum
 
@@ -272,5 +276,7 @@ Public Enum SourceIDConstants
 	' Another version's names (115 SessionAlerts).
 	mmSourceIDChart = mmSourcePersonID
 	mmSourceIDEncounter = mmSourceEncounterID
+	' Another version's name (005 ExternalMpi).
+	PersonID = mmSourcePersonID
 
 End Enum

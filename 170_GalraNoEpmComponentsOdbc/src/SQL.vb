@@ -274,6 +274,9 @@ Public Enum TransTypeFormat
     ' Another version's names (115 SessionAlerts): text parameters and a binary column.
     mmOdbcString = mmFormatText
     mmOdbcBinary = mmFormatBinary
+    ' Another version's names (005 ExternalMpi): an SSN written with its dashes, and an id written as text.
+    _SSNMask = mmFormatSSNUM
+    _NoLookup = mmFormatText
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -287,4 +290,15 @@ Public Enum SignatureFormat
     mmSigNone = 0
     ' The statement names its database itself (licence tables); no signature columns are added.
     ngSFUseDBName = -3
+    ' Another version's names (005 ExternalMpi) for no signature.
+    None = mmSigNone
+    NoSignature = mmSigNone
+End Enum
+
+''' <summary>
+''' Another version's name (005 ExternalMpi) for the signature an update carries by default: who
+''' changed the row and when, as SignatureFormat.mmSigPartial.
+''' </summary>
+Public Enum UserSignatureConstants
+    DefaultSig = SignatureFormat.mmSigPartial
 End Enum

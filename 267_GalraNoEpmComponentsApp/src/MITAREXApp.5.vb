@@ -683,6 +683,8 @@ Public Enum EnterprisePreferenceKeyID
 	PersonUD12 = mmEntDefinedDemo12Caption
 	PersonUD13 = mmEntDefinedDemo13Caption
 	PersonUD14 = mmEntDefinedDemo14Caption
+	' Another version's name (005 ExternalMpi) for the enterprise's external system.
+	Enterprise_ExtSysID = mmEntExternalID
 End Enum
 
 ''' <summary>

@@ -1245,5 +1245,10 @@ Public Enum PreferenceKeyID As Integer
     mmAlwaysDisplayAlerts = mmAlertsShowContinuousInd
     ' A user's choice to see a source's alerts only once a session (115 SessionAlerts).
     mmUserShowAlertsOnceInSession = 1025
+    ' Another version's names (005 ExternalMpi): external MPI on, the practice's own external systems
+    ' (over the enterprise's) and its external system.
+    EXTERNAL_MPI_IND = mmExternalMPIInd
+    ePref_UseExtSysPract = mmOverrideEntEMPIInd
+    ePref_ExternalSystemOtherMPI = mmExternalID
 
 End Enum

@@ -4,7 +4,6 @@ using System.Drawing;
 using System.Windows.Forms;
 using GalraNo.Core.Logging;
 using GalraNo.iFX.Utilities.LogViewer.Controls;
-using GalraNo.iFX.Utilities.LogViewer.Properties;
 
 namespace GalraNo.iFX.Utilities.LogViewer {
     public partial class FilterCriteriaControl : UserControl {

@@ -53,5 +53,12 @@ namespace GalraNo.iFX.Utilities.LogViewer {
             var invokedExpr = Expression.Invoke(predicateRight, predicateLeft.Parameters);
             return Expression.Lambda<Func<T, bool>>(Expression.AndAlso(predicateLeft.Body, invokedExpr), predicateLeft.Parameters);
         }
+
+        /// <summary>
+        /// True where a search text holds a wildcard of VB's Like (*, ?, #, [).
+        /// </summary>
+        public static bool ContainsWildcardCharacters(string value) {
+            return value != null && value.IndexOfAny(new[] { '*', '?', '#', '[' }) >= 0;
+        }
     }
 }

@@ -2,21 +2,19 @@ using System;
 using System.Globalization;
 using System.IO;
 using System.Text;
-using System.Threading;
 using System.Xml;
 using GalraNo.Core.Cryptography;
 
 namespace GalraNo.Core.Logging
 {
     /// <summary>
-    /// Writes one &lt;event&gt; element a line (index, datetime, level, encrypted, message), with no root
-    /// element, so that a reader wraps the file in one. With encryption on, the message is
+    /// Writes one &lt;event&gt; element a line (datetime, level, encrypted, message), with no root
+    /// element, so that a reader wraps the file in one and numbers the events itself (the log viewer
+    /// adds each event's &lt;index&gt; when it reads the file). With encryption on, the message is
     /// NGEncrypt.EncryptAES(text, NGEncrypt.sNG_PASSWORD_KEY).
     /// </summary>
     public class XMLLogWriter : LogWriter
     {
-        private int m_Index;
-
         public XMLLogWriter(string name, string filePath, bool encrypt)
             : this(name, filePath, null, DefaultMaxFileSizeMB, encrypt)
         {
@@ -40,7 +38,6 @@ namespace GalraNo.Core.Logging
             using (XmlWriter w = XmlWriter.Create(sb, settings))
             {
                 w.WriteStartElement("event");
-                w.WriteElementString("index", Interlocked.Increment(ref m_Index).ToString(CultureInfo.InvariantCulture));
                 w.WriteElementString("datetime", msg.dateTime.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture));
                 w.WriteElementString("level", QueueMsg.LevelText(msg.level));
                 w.WriteElementString("encrypted", Encrypt ? "true" : "false");

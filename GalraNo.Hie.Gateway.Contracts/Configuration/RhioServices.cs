@@ -1,3 +1,4 @@
+using System.Runtime.Serialization;
 using GalraNo.Hie.Configuration.ConfigSections;
 
 namespace GalraNo.Hie.Gateway.Contracts.Configuration
@@ -86,8 +87,14 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
 
 namespace GalraNo.Hie.Gateway.Contracts
 {
-    /// <summary>A coded value (the SAML header's user category).</summary>
+    /// <summary>A coded value (the SAML header's user category; a patient's race, language, marital status).</summary>
+    [DataContract]
     public partial class CodeDto
     {
+        [DataMember]
+        public string Code { get; set; }
+
+        [DataMember]
+        public string DisplayName { get; set; }
     }
 }

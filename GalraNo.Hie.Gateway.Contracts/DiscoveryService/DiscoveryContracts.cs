@@ -86,7 +86,8 @@ namespace GalraNo.Hie.Gateway.Contracts.DiscoveryService.DataContracts
         [EnumMember] Xds,
         [EnumMember] Xdr,
         [EnumMember] Patient,
-        [EnumMember] MirthProxy
+        [EnumMember] MirthProxy,
+        [EnumMember] EMPI
     }
 
     /// <summary>Where one of the gateway's services listens.</summary>

@@ -24,7 +24,7 @@ Public Class LicenseTests
         Assert.False(bValid)
         Assert.False(oLicense.Definitions.Products(Product.ngEPM).ValidLicense)
         ' A silent session logs the reason (one event) instead of showing it.
-        Assert.Contains("<event><index>1</index>", File.ReadAllText(sLog))
+        Assert.Contains("<event><datetime>", File.ReadAllText(sLog))
     End Sub
 
     <Fact>

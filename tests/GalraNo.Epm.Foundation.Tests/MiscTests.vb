@@ -28,7 +28,7 @@ Public Class MiscTests
 
         Assert.Equal(400S, oMisc.SearchAheadDelay)
         ' The log keeps each message as one event (its text stored encrypted).
-        Assert.Contains("<event><index>1</index>", File.ReadAllText(sLog))
+        Assert.Contains("<event><datetime>", File.ReadAllText(sLog))
     End Sub
 
     <Fact>

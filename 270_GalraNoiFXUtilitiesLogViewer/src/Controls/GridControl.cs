@@ -135,8 +135,8 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
                 // cells.
                 this.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.DisplayedCells;
 
-                this.CollapseIcon = Properties.Resources.expand.ToBitmap();
-                this.ExpandIcon = Properties.Resources.colapse.ToBitmap();
+                this.CollapseIcon = Resources.expand.ToBitmap();
+                this.ExpandIcon = Resources.colapse.ToBitmap();
                 // Read once at construction. Changing GroupAndSortBySameColumn later does not
                 // update SortWithinGroup.
                 this.SortWithinGroup = !_bGroupAndSortBySameColumn;

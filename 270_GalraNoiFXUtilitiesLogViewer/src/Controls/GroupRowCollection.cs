@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 using System.Windows.Forms;
-using GalraNo.iFX.Utilities.LogViewer.Controls.OutlookGrid;
 
 namespace GalraNo.iFX.Utilities.LogViewer.Controls
 {

@@ -27,6 +27,23 @@ namespace Infragistics.Win.UltraWinGrid
         public BandEventArgs(UltraGridBand band) { Band = band; }
         public UltraGridBand Band { get; }
     }
+    public delegate void InitializeLayoutEventHandler(object sender, InitializeLayoutEventArgs e);
+
+    /// <summary>The filter conditions set on one column.</summary>
+    public class ColumnFilter
+    {
+        internal ColumnFilter(UltraGridColumn column) { Column = column; }
+        public UltraGridColumn Column { get; }
+        public System.Collections.Generic.List<object> FilterConditions { get; } = new System.Collections.Generic.List<object>();
+    }
+
+    public class AfterRowFilterChangedEventArgs : EventArgs
+    {
+        public AfterRowFilterChangedEventArgs(UltraGridColumn column, ColumnFilter newColumnFilter) { Column = column; NewColumnFilter = newColumnFilter; }
+        public UltraGridColumn Column { get; }
+        public ColumnFilter NewColumnFilter { get; }
+    }
+
     public class InitializeLayoutEventArgs : EventArgs
     {
         public InitializeLayoutEventArgs(UltraGridLayout layout) { Layout = layout; }
@@ -117,7 +134,9 @@ namespace Infragistics.Win.UltraWinGrid
 
     public partial class UltraGrid
     {
-        public event EventHandler<InitializeLayoutEventArgs> InitializeLayout;
+        public event InitializeLayoutEventHandler InitializeLayout;
+        /// <summary>Declared for callers; the stand-in draws no filter row, so it never raises it.</summary>
+        public event EventHandler<AfterRowFilterChangedEventArgs> AfterRowFilterChanged;
         public event EventHandler<BeforeSelectChangeEventArgs> BeforeSelectChange;
         public event EventHandler<BeforeSortChangeEventArgs> BeforeSortChange;
         public event EventHandler<BandEventArgs> AfterSortChange;

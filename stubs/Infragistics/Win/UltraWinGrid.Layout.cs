@@ -12,7 +12,7 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinGrid
 {
-    public enum AllowMultiCellOperation { Default, None, Copy, Cut, Delete, Paste, Undo, Redo, All }
+    [Flags] public enum AllowMultiCellOperation { Default = 0, None = 1, Copy = 2, CopyWithHeaders = 4, Cut = 8, Delete = 16, Paste = 32, Undo = 64, Redo = 128, All = 0xfe }
     public enum ColumnAutoSizeMode { Default, None, VisibleRows, SiblingRowsOnly, AllRowsInBand }
     public enum ColumnSizingArea { Default, HeadersOnly, CellsOnly, EntireColumn }
     public enum HeaderPlacement { Default, RepeatOnBreak, FixedOnTop, OncePerRowIsland, OncePerGroupedRowIsland }
@@ -242,6 +242,12 @@ namespace Infragistics.Win.UltraWinGrid
         public int RowSizingAutoMaxLines { get; set; }
         public SelectType SelectTypeCol { get; set; }
         public TipStyle TipStyleScroll { get; set; }
+        public TipStyle TipStyleCell { get; set; }
+        /// <summary>Filter settings are kept; the stand-in draws no filter row.</summary>
+        public DefaultableBoolean AllowRowFiltering { get; set; }
+        public FilterClearButtonLocation FilterClearButtonLocation { get; set; }
+        public FilterOperandStyle FilterOperandStyle { get; set; }
+        public FilterOperatorDefaultValue FilterOperatorDefaultValue { get; set; }
     }
 
     public partial class UltraGridLayout
@@ -828,6 +834,14 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 case UltraGridAction.EnterEditMode: return EnterEditMode();
                 case UltraGridAction.ExitEditMode: return IsInEditMode && ExitEditMode(false, false);
+                case UltraGridAction.CopySelectedCells:
+                {
+                    // The selected rows (else the active row), a line each, the shown cells separated by tabs.
+                    var rows = Selected.Rows.Count > 0 ? Selected.Rows.List.ToList() : (ActiveRow != null ? new List<UltraGridRow> { ActiveRow } : new List<UltraGridRow>());
+                    if (rows.Count == 0) return false;
+                    Clipboard.SetText(string.Join(Environment.NewLine, rows.Select(r => string.Join("\t", r.Band.Columns.Where(c => !c.HiddenResolved).Select(c => r.Cells[c].Text)))));
+                    return true;
+                }
                 case UltraGridAction.NextRow:
                 case UltraGridAction.PrevRow:
                 {

@@ -41,7 +41,13 @@ namespace Infragistics.Win.UltraWinGrid
     public enum RowSizingArea { Default, RowSelectorsOnly, RowBordersOnly, EntireRow }
     public enum SupportDataErrorInfo { None, RowsOnly, CellsOnly, RowsAndCells }
     public enum ColumnStyle { Default, Edit, EditButton, DropDown, DropDownList, DropDownValidate, DropDownCalendar, CheckBox }
-    public enum UltraGridAction { EnterEditMode, ExitEditMode, ToggleDropdown, CloseDropdown, NextCell, PrevCell, NextRow, PrevRow }
+    public enum UltraGridAction { EnterEditMode, ExitEditMode, ToggleDropdown, CloseDropdown, NextCell, PrevCell, NextRow, PrevRow, CopySelectedCells }
+    public enum SortComparisonType { Default, CaseInsensitive, CaseSensitive }
+    public enum FilterComparisonType { Default, CaseInsensitive, CaseSensitive }
+    public enum FilterOperandStyle { Default, None, Disabled, Edit, DropDownList, Combo, FilterUIProvider }
+    public enum FilterOperatorDefaultValue { Equals, NotEquals, LessThan, LessThanOrEqualTo, GreaterThan, GreaterThanOrEqualTo, Like, Match, NotLike, DoesNotMatch, StartsWith, DoesNotStartWith, EndsWith, DoesNotEndWith, Contains, DoesNotContain }
+    [Flags] public enum FilterOperatorDropDownItems { Default = 0, None = 1, Equals = 2, NotEquals = 4, LessThan = 8, LessThanOrEqualTo = 16, GreaterThan = 32, GreaterThanOrEqualTo = 64, Like = 128, Contains = 256, All = 0x7fffffff }
+    public enum FilterClearButtonLocation { Default, Row, FilterCell, RowAndFilterCell, Hidden }
 
     public class BeforeRowsDeletedEventArgs : System.ComponentModel.CancelEventArgs
     {
@@ -177,6 +183,58 @@ namespace Infragistics.Win.UltraWinGrid
         /// <summary>Bands laid out at design time; the grid's bands come from its data.</summary>
         public List<UltraGridBand> BandsSerializer { get; } = new List<UltraGridBand>();
 
+        /// <summary>
+        /// Saves the columns' settings of every band (caption, width, hidden, position, sort) as XML;
+        /// Load and LoadFromXml put them back on the columns of the same keys.
+        /// </summary>
+        public void SaveAsXml(System.IO.Stream stream) { Save(stream); }
+        public void LoadFromXml(System.IO.Stream stream) { Load(stream); }
+
+        public void Save(System.IO.Stream stream)
+        {
+            var doc = new System.Xml.Linq.XElement("Layout",
+                Bands.List.Select(b => new System.Xml.Linq.XElement("Band", new System.Xml.Linq.XAttribute("index", b.Index),
+                    b.Columns.Select(c => new System.Xml.Linq.XElement("Column",
+                        new System.Xml.Linq.XAttribute("key", c.Key),
+                        new System.Xml.Linq.XAttribute("caption", c.Header.Caption ?? ""),
+                        new System.Xml.Linq.XAttribute("width", c.Width),
+                        new System.Xml.Linq.XAttribute("hidden", c.Hidden),
+                        new System.Xml.Linq.XAttribute("position", c.Header.VisiblePosition),
+                        new System.Xml.Linq.XAttribute("sort", b.SortedColumns.List.Contains(c) ? c.SortIndicator.ToString() : "None"))))));
+            doc.Save(stream);
+        }
+
+        public void Load(string fileName)
+        {
+            using (var stream = System.IO.File.OpenRead(fileName)) Load(stream);
+        }
+
+        public void Load(System.IO.Stream stream)
+        {
+            var doc = System.Xml.Linq.XElement.Load(stream);
+            foreach (var be in doc.Elements("Band"))
+            {
+                int index = (int)be.Attribute("index");
+                if (index < 0 || index >= Bands.Count) continue;
+                var band = Bands[index];
+                band.SortedColumns.List.Clear();
+                foreach (var ce in be.Elements("Column"))
+                {
+                    var key = (string)ce.Attribute("key");
+                    if (!band.Columns.Exists(key)) continue;
+                    var c = band.Columns[key];
+                    c.Header.Caption = (string)ce.Attribute("caption");
+                    c.Width = (int)ce.Attribute("width");
+                    c.Hidden = (bool)ce.Attribute("hidden");
+                    c.Header.VisiblePosition = (int)ce.Attribute("position");
+                    var sort = (SortIndicator)Enum.Parse(typeof(SortIndicator), (string)ce.Attribute("sort"));
+                    if (sort == SortIndicator.Ascending || sort == SortIndicator.Descending) band.SortedColumns.Add(c, sort == SortIndicator.Descending);
+                    else c.SortIndicator = SortIndicator.None;
+                }
+            }
+            grid.DataChanged();
+        }
+
         /// <summary>Widens each visible column of every band to its widest header or cell text.</summary>
         public void PerformAutoResizeColumns(bool sizeHiddenColumns, PerformAutoSizeType type)
         {
@@ -244,6 +302,25 @@ namespace Infragistics.Win.UltraWinGrid
         /// <summary>A column laid out at design time, before it belongs to a band.</summary>
         public UltraGridColumn(string key) : this(null, key, null, false) { }
         public UltraGridColumn(string key, int visiblePosition) : this(null, key, null, false) { Header.VisiblePosition = visiblePosition; }
+        /// <summary>A design-time column with its sort: (key, visible position, value list, sorted-columns index, sort indicator, hidden).</summary>
+        public UltraGridColumn(string key, int visiblePosition, object valueList, int sortedIndex, SortIndicator sortIndicator, bool hidden)
+            : this(null, key, null, false) { Header.VisiblePosition = visiblePosition; ValueList = valueList as ValueList; SortIndicator = sortIndicator; Hidden = hidden; }
+        /// <summary>Hidden itself or through its band.</summary>
+        public bool HiddenResolved => Hidden || (Band != null && Band.Hidden);
+        public ColumnAutoSizeMode AutoSizeMode { get; set; }
+        /// <summary>CaseSensitive sorts texts with their case.</summary>
+        public SortComparisonType SortComparisonType { get; set; }
+        /// <summary>Filter settings are kept; the stand-in draws no filter row.</summary>
+        public FilterComparisonType FilterComparisonType { get; set; }
+        public FilterOperandStyle FilterOperandStyle { get; set; }
+        public FilterOperatorDefaultValue FilterOperatorDefaultValue { get; set; }
+        public FilterOperatorDropDownItems FilterOperatorDropDownItems { get; set; }
+
+        /// <summary>Widens the column to its widest header or cell text; None leaves it as it is.</summary>
+        public void PerformAutoResize(PerformAutoSizeType type)
+        {
+            if (type != PerformAutoSizeType.None) PerformAutoResize();
+        }
         public UltraGridBand Band { get; internal set; }
         private string key;
         /// <summary>The column's name; a bound column's key is its data field and stays.</summary>
@@ -299,6 +376,7 @@ namespace Infragistics.Win.UltraWinGrid
         internal ColumnsCollection(UltraGridBand band) { this.band = band; }
 
         public int Count => List.Count;
+        public int BoundColumnsCount => List.Count(c => c.IsBound);
         public UltraGridColumn this[int index] => List[index];
         public UltraGridColumn this[string key] => List.FirstOrDefault(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase)) ?? throw new ArgumentException("Key not found: " + key, nameof(key));
         public UltraGridColumn this[UltraGridColumn column] => column;
@@ -443,7 +521,7 @@ namespace Infragistics.Win.UltraWinGrid
     /// The rows of one band under one parent (or the top band), read again from the data whenever it
     /// has changed. A row keeps its object (and so its selection, settings and Tag) while its data row stays.
     /// </summary>
-    public partial class RowsCollection : IEnumerable
+    public partial class RowsCollection : IEnumerable<UltraGridRow>
     {
         private readonly UltraGridBase grid;
         private readonly UltraGridRow parentRow;
@@ -461,6 +539,7 @@ namespace Infragistics.Win.UltraWinGrid
         public int Count => Ensure().Count;
         public UltraGridRow this[int index] => Ensure()[index];
         public RowEnumerator GetEnumerator() => new RowEnumerator(Ensure().ToList());
+        IEnumerator<UltraGridRow> IEnumerable<UltraGridRow>.GetEnumerator() => Ensure().ToList().GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
 
         /// <summary>Expands every row (and, when recursive, every row below it).</summary>
@@ -510,7 +589,9 @@ namespace Infragistics.Win.UltraWinGrid
                 {
                     foreach (var c in keys)
                     {
-                        int cmp = c.SortComparer != null ? c.SortComparer.Compare(a.r.Cells[c], b.r.Cells[c]) : CompareValues(a.r.Cells[c].Value, b.r.Cells[c].Value);
+                        int cmp = c.SortComparer != null ? c.SortComparer.Compare(a.r.Cells[c], b.r.Cells[c])
+                                : c.SortComparisonType == SortComparisonType.CaseSensitive && a.r.Cells[c].Value is string x && b.r.Cells[c].Value is string y ? string.Compare(x, y, StringComparison.CurrentCulture)
+                                : CompareValues(a.r.Cells[c].Value, b.r.Cells[c].Value);
                         if (c.SortIndicator == SortIndicator.Descending) cmp = -cmp;
                         if (cmp != 0) return cmp;
                     }
@@ -624,6 +705,8 @@ namespace Infragistics.Win.UltraWinGrid
         public bool IsExpanded => Expanded;
         public bool IsGroupByRow => false;
         public bool IsFilteredOut => false;
+        /// <summary>Hidden itself or filtered out.</summary>
+        public bool HiddenResolved => Hidden || IsFilteredOut;
         /// <summary>The row's place among the rows shown (expanded child rows included), or -1.</summary>
         public int VisibleIndex => GridElements.Displayed(grid.Rows).ToList().IndexOf(this);
         public object GetCellValue(string columnKey) => Cells[columnKey].Value;

@@ -1,5 +1,6 @@
-using GalraNo.briraRa.Utilities.LogViewer.Controls;
-using GalraNo.briraRa.Utilities.LogViewer.LogViewer;
+using GalraNo.iFX.Utilities.LogViewer.Controls;
+using GalraNo.iFX.Utilities.LogViewer;
+using GalraNo.iFX.Utilities.LogViewer.LogViewer;
 
 namespace GalraNo.briraRa.Utilities.LogViewer
 {

@@ -6,18 +6,21 @@ using System.Windows.Forms;
 using System.Xml.Serialization;
 using Microsoft.Office.Interop.Excel;
 using GalraNo.Core.Cryptography;
-using GalraNo.briraRa.Utilities.LogViewer.Common;
+using GalraNo.iFX.Utilities.LogViewer.Common;
 using Microsoft.Win32;
-using GalraNo.briraRa.Utilities.LogViewer.Controls;
+using GalraNo.iFX.Utilities.LogViewer.Controls;
 using System.ComponentModel;
 using System.Drawing;
 using System.Xml.Linq;
 using System.Linq;
-using GalraNo.briraRa.Utilities.LogViewer.LogViewer;
+using GalraNo.iFX.Utilities.LogViewer;
+using GalraNo.iFX.Utilities.LogViewer.LogViewer;
 using System.Collections.Generic;
 
 namespace GalraNo.briraRa.Utilities.LogViewer
 {
+    using Utilities = GalraNo.iFX.Utilities.LogViewer.Utilities;
+
     public partial class LogViewerControl : UserControl
     {
 
