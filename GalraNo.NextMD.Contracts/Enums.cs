@@ -103,20 +103,6 @@ namespace GalraNo.GaldaRel.Contracts
     }
 
     /// <summary>Where a queue processor may run.</summary>
-    public enum QueueProcessorScope
-    {
-        Session = 0,
-        Any,
-        Global,
-        Shared,
-        ClientDB,
-        PortalServerDB,
-        Server,
-        ServerProcessor,
-        Foothold,
-        Configuration
-    }
-
     /// <summary>Whether a queue processor configuration has been loaded.</summary>
     public enum QueueProcessorConfigState
     {
@@ -186,6 +172,20 @@ namespace GalraNo.GaldaRel.Contracts
 
 namespace GalraNo.GaldaRel.Attributes
 {
+    public enum QueueProcessorScope
+    {
+        Session = 0,
+        Any,
+        Global,
+        Shared,
+        ClientDB,
+        PortalServerDB,
+        Server,
+        ServerProcessor,
+        Foothold,
+        Configuration
+    }
+
     /// <summary>Priority of a message type; a queue processor may be limited to one priority.</summary>
     public enum MessagePriority
     {

@@ -15,6 +15,12 @@ namespace GalraNo.NextMD.Core
             Name = string.Empty;
         }
 
+        public NGWebEntity(string id, string name)
+        {
+            Id = id;
+            Name = name;
+        }
+
         public virtual string Id { get; set; }
 
         public virtual string Name { get; set; }

@@ -31,6 +31,23 @@ namespace GalraNo.NextMD.Core
                 Walk(doc.DocumentElement, String.Empty);
         }
 
+        /// <summary>Walks an XML text the same way; 0 where it parsed, else -1 (the events raised up to the fault stand).</summary>
+        public int ParseXMLString(String xml)
+        {
+            try
+            {
+                XmlDocument doc = new XmlDocument();
+                doc.LoadXml(xml);
+                if (doc.DocumentElement != null)
+                    Walk(doc.DocumentElement, String.Empty);
+                return 0;
+            }
+            catch (XmlException)
+            {
+                return -1;
+            }
+        }
+
         private void Walk(XmlElement element, String parentName)
         {
             bool hasChildElements = false;

@@ -21,4 +21,12 @@ namespace GalraNo.GaldaRel.Data
             return value;
         }
     }
+
+    /// <summary>A parameter holding the current UTC time.</summary>
+    public class SmartParamDateTimeUTCNow : SmartParam
+    {
+        public SmartParamDateTimeUTCNow(string name)
+            : base(name, DateTime.UtcNow)
+        { }
+    }
 }

@@ -42,6 +42,7 @@ namespace GalraNo.GaldaRel.Contracts
     /// the site that sent it, its body (a serialized contract) and attachments.
     /// </summary>
     [Serializable]
+    [XmlInclude(typeof(GalraNo.GaldaRel.Appointments.EPMAppointment))]
     public class QueuedMessage : iQueuedMessage
     {
         public QueuedMessage()
@@ -74,6 +75,9 @@ namespace GalraNo.GaldaRel.Contracts
 
         public int ProcessAttempts { get; set; }
 
+        /// <summary>The outcome a client reports for the message once it has processed it.</summary>
+        public string ErrorMessage { get; set; }
+
         public override string ToString()
         {
             return string.Format("Queued Message {0}, Type {1}, Practice {2}, Attempts {3}", Id, Type, NxPracticeId, ProcessAttempts);
@@ -83,6 +87,15 @@ namespace GalraNo.GaldaRel.Contracts
 
 namespace GalraNo.GaldaRel.Engines
 {
+    /// <summary>The next message waiting for an enterprise: its id and type name.</summary>
+    [Serializable]
+    public class QueueMessageCount
+    {
+        public string Id { get; set; }
+
+        public string Name { get; set; }
+    }
+
     /// <summary>Takes messages off a queue and settles them once processed.</summary>
     public interface IMessageQueueEngine
     {
@@ -121,6 +134,11 @@ namespace GalraNo.GaldaRel.Engines
             m_MaxProcessingAttempts = maxProcessingAttempts;
             m_MessageTypes = messageTypes ?? new string[0];
         }
+
+        /// <summary>The portal server's queue of messages waiting for the sites, without an attempt limit.</summary>
+        public MessageQueueEngine(ISession session, IConfigurationProvider configProvider, ISessionProvider sessionProvider)
+            : this(session, configProvider, sessionProvider, MessagesQueues.ServerMessageQueue, 0)
+        { }
 
         public MessagesQueues Queue
         {
@@ -202,6 +220,65 @@ namespace GalraNo.GaldaRel.Engines
                 }
             }
             return result.ToArray();
+        }
+
+        /// <summary>The queued message of that id (null where it is no longer queued); it stays queued until removed.</summary>
+        public QueuedMessage DeQueue(Guid id)
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+            using (IDataReader reader = cdb.Query("SELECT row_id, message_xml, process_attempts FROM message_queue WHERE queue_name = @queue_name AND row_id = @row_id",
+                CommandBehavior.Default, new SmartParam("@queue_name", m_Queue.ToString()), new SmartParam("@row_id", id.ToString().ToUpper())))
+            {
+                return reader.Read() ? Read(reader) : null;
+            }
+        }
+
+        /// <summary>Up to maxRecords messages for the practices of an enterprise, oldest first.</summary>
+        public QueuedMessage[] DeQueue(int maxRecords, string enterpriseId)
+        {
+            List<QueuedMessage> result = new List<QueuedMessage>();
+            using (ClientDatabaseConnection cdb = Connect())
+            using (IDataReader reader = cdb.Query(SQL_ENTERPRISE_MESSAGES, CommandBehavior.Default, EnterpriseParams(enterpriseId)))
+            {
+                while ((maxRecords <= 0 || result.Count < maxRecords) && reader.Read())
+                    result.Add(Read(reader));
+            }
+            return result.ToArray();
+        }
+
+        /// <summary>
+        /// The id and type of the next message for the practices of an enterprise, null where none waits. The
+        /// message stays queued; olderClient (a site that sends no acknowledgement) reads the same queue.
+        /// </summary>
+        public QueueMessageCount PeekNextType(string enterpriseId, bool olderClient)
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+            using (IDataReader reader = cdb.Query(SQL_ENTERPRISE_MESSAGES, CommandBehavior.Default, EnterpriseParams(enterpriseId)))
+            {
+                if (!reader.Read())
+                    return null;
+                QueuedMessage msg = Read(reader);
+                return new QueueMessageCount { Id = msg.Id, Name = msg.Type };
+            }
+        }
+
+        private const string SQL_ENTERPRISE_MESSAGES =
+            "SELECT row_id, message_xml, process_attempts FROM message_queue WHERE queue_name = @queue_name " +
+            "AND nx_practice_id IN (SELECT practice_id FROM practice WHERE enterprise_id = @enterprise_id) " +
+            "AND (@max_attempts <= 0 OR process_attempts < @max_attempts) ORDER BY create_timestamp, row_id";
+
+        private SmartParam[] EnterpriseParams(string enterpriseId)
+        {
+            return new SmartParam[] { new SmartParam("@queue_name", m_Queue.ToString()), new SmartParam("@enterprise_id", enterpriseId),
+                new SmartParam("@max_attempts", m_MaxProcessingAttempts) };
+        }
+
+        private static QueuedMessage Read(IDataReader reader)
+        {
+            QueuedMessage msg = FromXml(reader.GetValue(1).ToString());
+            msg.Id = reader.GetValue(0).ToString();
+            msg.ProcessAttempts = Convert.ToInt32(reader.GetValue(2));
+            return msg;
         }
 
         /// <summary>Counts a failed attempt; the message stays queued.</summary>

@@ -23,9 +23,17 @@ namespace GalraNo.GaldaRel
             DeleteInd = "N";
             CreatedBy = string.Empty;
             ModifiedBy = string.Empty;
-            CreateTimestamp = DateTime.Now;
-            ModifyTimestamp = CreateTimestamp;
+            CreateTimeStamp = DateTime.Now;
+            ModifyTimeStamp = CreateTimeStamp;
             LastErrorMessage = string.Empty;
+        }
+
+        /// <summary>An object known by its id and name only (a user or practice a save or export is done for).</summary>
+        public NGWebObject(string id, string name)
+            : this()
+        {
+            Id = id;
+            Name = name;
         }
 
         /// <summary>Copies the base fields of another object.</summary>
@@ -39,8 +47,8 @@ namespace GalraNo.GaldaRel
             DeleteInd = src.DeleteInd;
             CreatedBy = src.CreatedBy;
             ModifiedBy = src.ModifiedBy;
-            CreateTimestamp = src.CreateTimestamp;
-            ModifyTimestamp = src.ModifyTimestamp;
+            CreateTimeStamp = src.CreateTimeStamp;
+            ModifyTimeStamp = src.ModifyTimeStamp;
         }
 
         /// <summary>Reads every column of the reader's current row through SetValue.</summary>
@@ -57,11 +65,15 @@ namespace GalraNo.GaldaRel
 
         public string ModifiedBy { get; set; }
 
-        public DateTime CreateTimestamp { get; set; }
+        public DateTime CreateTimeStamp { get; set; }
 
-        public DateTime ModifyTimestamp { get; set; }
+        public DateTime ModifyTimeStamp { get; set; }
 
         public string LastErrorMessage { get; set; }
+
+        /// <summary>Set where a value changed since the object was loaded or saved.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool IsDirty { get; set; }
 
         /// <summary>The value of a column, null for a database null.</summary>
         protected object ExtractField(IDataReader reader, int index)
@@ -89,11 +101,11 @@ namespace GalraNo.GaldaRel
                     break;
                 case "CREATE_TIMESTAMP":
                     if (val != null)
-                        CreateTimestamp = Convert.ToDateTime(val);
+                        CreateTimeStamp = Convert.ToDateTime(val);
                     break;
                 case "MODIFY_TIMESTAMP":
                     if (val != null)
-                        ModifyTimestamp = Convert.ToDateTime(val);
+                        ModifyTimeStamp = Convert.ToDateTime(val);
                     break;
                 default:
                     break;
@@ -128,7 +140,7 @@ namespace GalraNo.GaldaRel
             if (string.IsNullOrEmpty(CreatedBy))
                 CreatedBy = user;
             ModifiedBy = user;
-            ModifyTimestamp = DateTime.Now;
+            ModifyTimeStamp = DateTime.Now;
             return new SmartParam[]
             {
                 new SmartParam("@Id", Id),
@@ -136,10 +148,10 @@ namespace GalraNo.GaldaRel
                 new SmartParam("@delete_ind", DeleteInd),
                 new SmartParam("@created_by", CreatedBy),
                 new SmartParam("@nx_created_by", CreatedBy),
-                new SmartParam("@create_timestamp", CreateTimestamp),
+                new SmartParam("@create_timestamp", CreateTimeStamp),
                 new SmartParam("@modified_by", ModifiedBy),
                 new SmartParam("@nx_modified_by", ModifiedBy),
-                new SmartParam("@modify_timestamp", ModifyTimestamp)
+                new SmartParam("@modify_timestamp", ModifyTimeStamp)
             };
         }
 
@@ -193,6 +205,7 @@ namespace GalraNo.GaldaRel
                 if (string.IsNullOrEmpty(sql))
                     throw new NotSupportedException(GetType().Name + " has no SQL to save it with.");
                 cdb.ExecuteNonQuery(sql, parms);
+                IsDirty = false;
                 return true;
             }
             catch (Exception ex)
@@ -230,6 +243,20 @@ namespace GalraNo.GaldaRel
 
         public string LastErrorMessage { get; protected set; }
 
+        /// <summary>The rows of a query, one object each.</summary>
+        public NGWebArrayList(ClientDatabaseConnection cdb, string sql, params SmartParam[] parms)
+        {
+            LoadFromDatabase(cdb, sql, parms);
+        }
+
+        protected void LoadFromDatabase(ClientDatabaseConnection cdb, string sql, params SmartParam[] parms)
+        {
+            using (DBCommand cmd = cdb.CreateDBCommand(sql, parms))
+            {
+                LoadFromDatabase(cdb, cmd);
+            }
+        }
+
         protected void LoadFromDatabase(ClientDatabaseConnection cdb, DBCommand cmd)
         {
             System.Reflection.ConstructorInfo ci = typeof(T).GetConstructor(new Type[] { typeof(IDataReader) });
@@ -238,6 +265,12 @@ namespace GalraNo.GaldaRel
                 while (reader.Read())
                     Add((T)ci.Invoke(new object[] { reader }));
             }
+        }
+
+        /// <summary>True where an object of that id is in the list.</summary>
+        public bool ContainsId(string id)
+        {
+            return FindById(id).Count > 0;
         }
 
         /// <summary>The objects of that id.</summary>
@@ -257,5 +290,17 @@ namespace GalraNo.GaldaRel
         public NGWebDictionary(IDictionary<string, T> src)
             : base(src)
         { }
+
+        /// <summary>The rows of a query, one object each, by the object's id.</summary>
+        public NGWebDictionary(ClientDatabaseConnection cdb, string sql)
+        {
+            LoadFromDatabase(cdb, sql);
+        }
+
+        protected void LoadFromDatabase(ClientDatabaseConnection cdb, string sql)
+        {
+            foreach (T item in new NGWebArrayList<T>(cdb, sql))
+                this[item.Id] = item;
+        }
     }
 }

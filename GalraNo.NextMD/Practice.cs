@@ -1,21 +1,77 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using GalraNo.Core.ExceptionHandling;
 using GalraNo.Data;
+using GalraNo.GaldaRel.Guardian;
+using GalraNo.NextMD.Core;
 using GalraNo.NextMD.Data;
 
 namespace GalraNo.GaldaRel.Practice
 {
-    /// <summary>A user of the EMR as the portal objects name them (id and name).</summary>
+    /// <summary>
+    /// A user of the EMR as the portal objects name them (table nx_emr_user): id and name, login, the
+    /// practice and enterprise, and the person.
+    /// </summary>
     [Serializable]
     public class EmrUser : NGWebObject
     {
         public EmrUser()
-        { }
+        {
+            LoginId = PracticeId = EnterpriseId = string.Empty;
+            Person = new NGWebPerson();
+        }
 
         public EmrUser(IDataReader reader)
             : base(reader)
         { }
+
+        public string LoginId { get; set; }
+
+        public string PracticeId { get; set; }
+
+        public string EnterpriseId { get; set; }
+
+        public NGWebPerson Person { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "LOGIN_ID": LoginId = val; return true;
+                case "PRACTICE_ID": PracticeId = val; return true;
+                case "ENTERPRISE_ID": EnterpriseId = val; return true;
+                case "USER_NAME": Name = val; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_emr_user WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_emr_user (row_id, user_name, login_id, practice_id, enterprise_id, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @login_id, @practice_id, @enterprise_id, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_emr_user SET user_name = @Name, login_id = @login_id, practice_id = @practice_id, enterprise_id = @enterprise_id, " +
+                "delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@login_id", LoginId));
+            parms.Add(new SmartParam("@practice_id", PracticeId));
+            parms.Add(new SmartParam("@enterprise_id", EnterpriseId));
+            return parms.ToArray();
+        }
     }
 
     /// <summary>An EMR user with the details the portal sessions carry.</summary>
@@ -42,10 +98,13 @@ namespace GalraNo.GaldaRel.Practice
             Name = "Service Account";
         }
 
-        /// <summary>Records the service account against a client database; nothing is kept for it there.</summary>
+        /// <summary>
+        /// Records the service account as a user of a client database (inserted the first time, else
+        /// updated), so that the rows the processors save under its id name a known user.
+        /// </summary>
         public bool Save(ClientDatabaseConnection cdb, ServiceUserAccount account)
         {
-            return true;
+            return base.Save(cdb, account);
         }
     }
 
@@ -55,7 +114,7 @@ namespace GalraNo.GaldaRel.Practice
     {
         public GaldaRelPractice()
         {
-            EnterpriseId = string.Empty;
+            EnterpriseId = PracticeId = NxEnterpriseId = NxSystemId = HomeLinkUrl = FromEmail = EmailAlias = string.Empty;
         }
 
         public GaldaRelPractice(IDataReader reader)
@@ -64,6 +123,20 @@ namespace GalraNo.GaldaRel.Practice
 
         public string EnterpriseId { get; set; }
 
+        public string PracticeId { get; set; }
+
+        public string NxEnterpriseId { get; set; }
+
+        public string NxSystemId { get; set; }
+
+        public string HomeLinkUrl { get; set; }
+
+        /// <summary>The sender address the practice set for its portal e-mail (empty: the configured default).</summary>
+        public string FromEmail { get; set; }
+
+        /// <summary>The sender name shown with FromEmail.</summary>
+        public string EmailAlias { get; set; }
+
         public bool IsSelected { get; set; }
 
         protected override bool SetValue(int index, ref IDataReader reader)
@@ -71,7 +144,22 @@ namespace GalraNo.GaldaRel.Practice
             switch (reader.GetName(index).Trim().ToUpper())
             {
                 case "PRACTICE_ID":
-                    Id = Convert.ToString(ExtractField(reader, index));
+                    Id = PracticeId = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "NX_ENTERPRISE_ID":
+                    NxEnterpriseId = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "NX_SYSTEM_ID":
+                    NxSystemId = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "HOME_LINK_URL":
+                    HomeLinkUrl = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "FROM_EMAIL":
+                    FromEmail = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "EMAIL_ALIAS":
+                    EmailAlias = Convert.ToString(ExtractField(reader, index));
                     return true;
                 case "PRACTICE_NAME":
                     Name = Convert.ToString(ExtractField(reader, index));
@@ -95,7 +183,7 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelPracticesCollection(ClientDatabaseConnection cdb)
         {
             using (DBCommand cmd = cdb.CreateDBCommand(
-                "SELECT practice_id, practice_name, enterprise_id FROM practice WHERE delete_ind = 'N' OR delete_ind IS NULL ORDER BY practice_name"))
+                "SELECT practice_id, practice_name, enterprise_id, nx_enterprise_id, nx_system_id, home_link_url, from_email, email_alias FROM practice WHERE delete_ind = 'N' OR delete_ind IS NULL ORDER BY practice_name"))
             {
                 LoadFromDatabase(cdb, cmd);
             }
@@ -104,7 +192,7 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelPracticesCollection(ClientDatabaseConnection cdb, string practiceId)
         {
             using (DBCommand cmd = cdb.CreateDBCommand(
-                "SELECT practice_id, practice_name, enterprise_id FROM practice WHERE practice_id = @practice_id",
+                "SELECT practice_id, practice_name, enterprise_id, nx_enterprise_id, nx_system_id, home_link_url, from_email, email_alias FROM practice WHERE practice_id = @practice_id",
                 new SmartParam("@practice_id", practiceId)))
             {
                 LoadFromDatabase(cdb, cmd);
@@ -117,7 +205,9 @@ namespace GalraNo.GaldaRel.Practice
     public class GaldaRelEnterprise : NGWebObject
     {
         public GaldaRelEnterprise()
-        { }
+        {
+            ClientServiceVersion = string.Empty;
+        }
 
         public GaldaRelEnterprise(GaldaRelEnterprise src)
             : base(src)
@@ -126,6 +216,24 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelEnterprise(IDataReader reader)
             : base(reader)
         { }
+
+        /// <summary>The version of the comm service the enterprise's site last connected with.</summary>
+        public string ClientServiceVersion { get; set; }
+
+        /// <summary>Stamps the enterprise's last connection with the current time; a failure is kept in LastErrorMessage.</summary>
+        public void UpdateConnectionStats(ClientDatabaseConnection cdb)
+        {
+            try
+            {
+                LastErrorMessage = string.Empty;
+                cdb.ExecuteNonQuery("UPDATE enterprise SET last_connect_timestamp = @now WHERE enterprise_id = @enterprise_id",
+                    new SmartParam("@now", DateTime.Now), new SmartParam("@enterprise_id", Id));
+            }
+            catch (Exception ex)
+            {
+                LastErrorMessage = UtilityFunctions.RecursiveExceptionMessage(ex);
+            }
+        }
 
         protected override bool SetValue(int index, ref IDataReader reader)
         {
@@ -136,6 +244,9 @@ namespace GalraNo.GaldaRel.Practice
                     return true;
                 case "ENTERPRISE_NAME":
                     Name = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "CLIENT_SERVICE_VERSION":
+                    ClientServiceVersion = Convert.ToString(ExtractField(reader, index));
                     return true;
                 default:
                     return base.SetValue(index, ref reader);
@@ -153,7 +264,7 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb, string enterpriseId)
         {
             using (DBCommand cmd = cdb.CreateDBCommand(
-                "SELECT enterprise_id, enterprise_name FROM enterprise WHERE enterprise_id = @enterprise_id",
+                "SELECT enterprise_id, enterprise_name, client_service_version FROM enterprise WHERE enterprise_id = @enterprise_id",
                 new SmartParam("@enterprise_id", enterpriseId)))
             {
                 LoadFromDatabase(cdb, cmd);
@@ -168,6 +279,9 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelSiteInfo()
         {
             InternalIPAddress = string.Empty;
+            IPAddress = string.Empty;
+            MachineName = string.Empty;
+            DBName = string.Empty;
             Environment = string.Empty;
             DBVersion = string.Empty;
             ClientVersion = string.Empty;
@@ -179,12 +293,23 @@ namespace GalraNo.GaldaRel.Practice
             if (src == null)
                 return;
             InternalIPAddress = src.InternalIPAddress;
+            IPAddress = src.IPAddress;
+            MachineName = src.MachineName;
+            DBName = src.DBName;
             Environment = src.Environment;
             DBVersion = src.DBVersion;
             ClientVersion = src.ClientVersion;
         }
 
         public string InternalIPAddress { get; set; }
+
+        /// <summary>The address the site connects from.</summary>
+        public string IPAddress { get; set; }
+
+        public string MachineName { get; set; }
+
+        /// <summary>The site's database.</summary>
+        public string DBName { get; set; }
 
         public string Environment { get; set; }
 

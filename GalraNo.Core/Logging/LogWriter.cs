@@ -102,6 +102,12 @@ namespace GalraNo.Core.Logging
                 foreach (FileInfo f in old)
                     f.Delete();
             }
+            if (Logger.ArchiveDaysToKeep > 0)
+            {
+                foreach (FileInfo f in new DirectoryInfo(ArchivePath).GetFiles(baseName + "_*" + Path.GetExtension(FilePath)))
+                    if (f.LastWriteTime < DateTime.Now.AddDays(-Logger.ArchiveDaysToKeep))
+                        f.Delete();
+            }
         }
 
         public void Dispose()

@@ -20,6 +20,9 @@ namespace GalraNo.Core.Logging
             get { return LevelSettings.Instance; }
         }
 
+        /// <summary>How many days archived log files are kept; 0 or less keeps them all.</summary>
+        public static int ArchiveDaysToKeep { get; set; }
+
         public static LogEvents LogEvents
         {
             get { return s_LogEvents; }
@@ -153,6 +156,7 @@ namespace GalraNo.Core.Logging
 
         public static void Protocol(string message) { Log((LogWriter)null, LogLevel.PRO, message); }
         public static void Protocol(string target, string message) { Log(target, LogLevel.PRO, message); }
+        public static void Protocol(LogWriter writer, string message) { Log(writer, LogLevel.PRO, message); }
 
         public static void SQL(LogWriter writer, string message) { Log(writer, LogLevel.SQL, message); }
     }

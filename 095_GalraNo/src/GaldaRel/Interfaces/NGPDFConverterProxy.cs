@@ -222,7 +222,7 @@ namespace GalraNo.GaldaRel.Interfaces
 				{
 					// These formats are first rewritten in place to a bitmap by the external
 					// viewer. The overwritten file is then converted as a BMP image.
-					Interop.INGImageViewerProxy kodakViewer = Interop.ComObjects.CreateImageViewerProxy(UtilityFunctions.GetExecutableFolder() + "ImageGear");
+					ASPOSEWrapper.Interop.INGImageViewerProxy kodakViewer = ASPOSEWrapper.Interop.NGImageViewerProxy.CreateImageViewerProxy(UtilityFunctions.GetExecutableFolder() + "ImageGear");
 					try
 					{
 						kodakViewer.ConvertToBitmap(rawFile, rawFile);

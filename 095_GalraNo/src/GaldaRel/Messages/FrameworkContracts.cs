@@ -4,6 +4,8 @@
 // their callers and implementers in this part.
 using System;
 using GalraNo.GaldaRel.Contracts;
+using GalraNo.GaldaRel.Attributes;
+using GalraNo.GaldaRel.Data;
 using GalraNo.GaldaRel.Practice;
 using GalraNo.NextMD.Messages;
 
@@ -12,16 +14,31 @@ namespace GalraNo.GaldaRel.Messages
     /// <summary>A queue processor's settings, session and configuration source in one.</summary>
     public interface iQueueProcessorConfig : ISession, ISessionProvider, IConfigurationProvider
     {
-    }
+        string Name { get; set; }
 
-    /// <summary>A message exchanged with the portal server.</summary>
-    public interface iGaldaRelMessage
-    {
-    }
+        string InstanceName { get; set; }
 
-    /// <summary>A message of the NextMD half, as the message handlers are created for it.</summary>
-    public interface iNextMDMessage
-    {
+        OdbcDataSource DSNEntry { get; set; }
+
+        bool Enabled { get; set; }
+
+        bool EnableLogFile { get; set; }
+
+        string LogDirectory { get; set; }
+
+        string LogArchiveDirectory { get; set; }
+
+        int LoggingEventThreshold { get; set; }
+
+        int MaxProcessingAttempts { get; set; }
+
+        long PollingPeriod { get; set; }
+
+        PollingInterval Interval { get; set; }
+
+        MessagesQueues QueueType { get; }
+
+        void LoadSettings();
     }
 
     /// <summary>A notification a queue processor raises.</summary>
@@ -31,14 +48,41 @@ namespace GalraNo.GaldaRel.Messages
 
     public delegate void OnQueueProcessorEvent(iQueueProcessorMessage message);
 
+    /// <summary>A line an automated test reports.</summary>
+    public delegate void AutomatedTestEvent(string msg);
+
     /// <summary>The end of one transaction, as the statistics count it.</summary>
     public interface iTransactionCompleteEvtArgs
     {
+        string MessageType { get; }
+
+        bool WasSucessful { get; }
+
+        string ErrorMessage { get; }
+
+        string TimeStamp { get; }
+
+        long ProcessingTime { get; }
     }
 
     /// <summary>The counters of one message type.</summary>
     public interface iBRILELIXStatistic
     {
+        string MessageType { get; }
+
+        string Name { get; }
+
+        int Count { get; }
+
+        int CountSucessful { get; }
+
+        int CountFailed { get; }
+
+        string LastTransTime { get; }
+
+        void Reset();
+
+        void Update(bool WasSuccessful, long trans_time, string errMsg);
     }
 
     /// <summary>The counters of all message types.</summary>
@@ -51,6 +95,13 @@ namespace GalraNo.GaldaRel.Messages
     /// <summary>A registered handler of a message type.</summary>
     public interface iMessageTypeHandler
     {
+        string Name { get; }
+
+        string TypeID { get; }
+
+        string TypeGUID { get; }
+
+        string Description { get; }
     }
 
     /// <summary>A status line a message processor publishes.</summary>
@@ -61,6 +112,19 @@ namespace GalraNo.GaldaRel.Messages
     /// <summary>A message passed over .NET Remoting between the service and its monitors.</summary>
     public interface iRemotingMessage
     {
+        string TimeStamp { get; }
+
+        string Message { get; }
+
+        string SourceID { get; }
+
+        string SourceName { get; }
+
+        string DatabaseName { get; }
+
+        enumRemotingMessageType MessageType { get; }
+
+        iRemotingMessage Clone();
     }
 
     public delegate void OnRemoteHostOnEvent(iRemotingMessage message);
@@ -73,6 +137,11 @@ namespace GalraNo.GaldaRel.Messages
     /// <summary>A monitor subscribed to the remoting host.</summary>
     public interface iRemoteClient
     {
+        string Name { get; set; }
+
+        string ID { get; set; }
+
+        void FireMessageReceived(iRemotingMessage msg);
     }
 
     public delegate void evtOnPracticeSelected(GaldaRelPractice practice, bool selected);
@@ -91,6 +160,28 @@ namespace GalraNo.GaldaRel.Contracts
     public interface iMessageProcessor
     {
         MessageHandlerDictionary ParentHandlerList { get; set; }
+
+        string LastErrorMsg { get; }
+
+        string InformationMessage { get; }
+
+        bool YieldToNextMessage { get; }
+
+        bool ProcessMessageClient();
+
+        bool ProcessMessageServer();
+
+        bool PreProcessClientMessage(ClientDatabaseConnection cdb);
+
+        bool PreProcessServerMessage(ClientDatabaseConnection cdb);
+
+        bool PostProcessClientMessage(ClientDatabaseConnection cdb, bool WasTransSuccessful, string success_msg);
+
+        bool PostProcessClientMessage(ClientDatabaseConnection cdb, bool WasTransSuccessful, string success_msg, bool deleteMessage);
+
+        bool PostProcessServerMessage(ClientDatabaseConnection cdb, bool WasTransSuccessful, string success_msg);
+
+        bool PostProcessServerMessage(ClientDatabaseConnection cdb, bool WasTransSuccessful, string success_msg, bool deleteMessage);
     }
 
     /// <summary>A processor of one queued message on the client or the server side.</summary>
@@ -111,6 +202,19 @@ namespace GalraNo.GaldaRel.Contracts
     /// <summary>The connection settings a transport layer is built from.</summary>
     public interface iClientCommunicationsConfig
     {
+        string ServerAddress { get; set; }
+
+        string ProxyServerAddress { get; set; }
+
+        string ServiceOverrideName { get; set; }
+
+        string SSLCertificateName { get; set; }
+
+        string TCPIPPortNumber { get; set; }
+
+        enumCertificateTypes SSLCertificateLocation { get; set; }
+
+        bool CompressionEnabled { get; set; }
     }
 
     /// <summary>How a site exchanges messages, documents and settings with the portal server.</summary>
@@ -161,5 +265,7 @@ namespace GalraNo.Core.UI
         event evtOnAllPracticesSelected OnAllPracticesSelected;
 
         GaldaRelPractice[] Practices { get; set; }
+
+        bool AllSelected { get; set; }
     }
 }

@@ -353,6 +353,12 @@ namespace GalraNo.GaldaRel.Remoting
             : base()
         {
         } // constructor
+
+        /// <summary>The object the producer and the consumer lock the queue on.</summary>
+        public object SyncRoot
+        {
+            get { return ((ICollection)this).SyncRoot; }
+        }
     } // end messages queue
 
     internal class GaldaRelSyncEvents

@@ -176,8 +176,9 @@ namespace GalraNo.NextMD.Messages
                     return;
                 }
 
-                // Load in memory the assembly
-                Assembly a = Assembly.LoadFrom(DLLName);
+                // Load in memory the assembly; a bare DLL name is taken from the executable's folder,
+                // where LoadFromAssembly found it.
+                Assembly a = Assembly.LoadFrom(System.IO.Path.Combine(GalraNo.NextMD.UtilityFunctions.GetExecutableFolder(), DLLName));
                 if (a == null)
                 {
                     throw new Exception("Failed to load Assembly : " + DLLName);

@@ -1,0 +1,226 @@
+using System;
+using System.Data;
+using GalraNo.Data;
+using GalraNo.NextMD.Data;
+
+namespace GalraNo.GaldaRel.Guardian
+{
+    /// <summary>The formats a portal e-mail goes out in; the value also steps the template id by 100.</summary>
+    public enum NGWebEmailFormat
+    {
+        PlainText = 0,
+        Html = 1
+    }
+
+    /// <summary>A person known to the portal (table nx_person): a patient, guardian or user.</summary>
+    [Serializable]
+    public class NGWebPerson : NGWebObject
+    {
+        public NGWebPerson()
+        {
+            FirstName = LastName = MiddleInitial = Salutation = Phone = string.Empty;
+        }
+
+        public NGWebPerson(IDataReader reader)
+            : base(reader)
+        { }
+
+        public string FirstName { get; set; }
+
+        public string LastName { get; set; }
+
+        public string MiddleInitial { get; set; }
+
+        public string Salutation { get; set; }
+
+        public string Phone { get; set; }
+
+        public string FullName
+        {
+            get { return (FirstName + " " + (string.IsNullOrEmpty(MiddleInitial) ? "" : MiddleInitial + " ") + LastName).Trim(); }
+        }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "FIRST_NAME": FirstName = val; return true;
+                case "LAST_NAME": LastName = val; return true;
+                case "MIDDLE_INITIAL": MiddleInitial = val; return true;
+                case "SALUTATION": Salutation = val; return true;
+                case "PHONE": Phone = val; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_person WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_person (row_id, first_name, last_name, middle_initial, salutation, phone, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @first_name, @last_name, @middle_initial, @salutation, @phone, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_person SET first_name = @first_name, last_name = @last_name, middle_initial = @middle_initial, salutation = @salutation, " +
+                "phone = @phone, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            System.Collections.Generic.List<SmartParam> parms = new System.Collections.Generic.List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@first_name", FirstName));
+            parms.Add(new SmartParam("@last_name", LastName));
+            parms.Add(new SmartParam("@middle_initial", MiddleInitial));
+            parms.Add(new SmartParam("@salutation", Salutation));
+            parms.Add(new SmartParam("@phone", Phone));
+            return parms.ToArray();
+        }
+    }
+
+    /// <summary>The person of an id, or of an account. The person's row is read either way; loadChildren is
+    /// accepted for the callers that go on to read its addresses (NGWebEmailAddressCollection).</summary>
+    [Serializable]
+    public class NGWebPersonCollection : NGWebArrayList<NGWebPerson>
+    {
+        private const string SQL_SELECT = "SELECT * FROM nx_person WHERE row_id = @row_id AND (delete_ind = 'N' OR delete_ind IS NULL)";
+
+        public NGWebPersonCollection()
+        { }
+
+        public NGWebPersonCollection(ClientDatabaseConnection cdb, string personId, bool loadChildren)
+            : base(cdb, SQL_SELECT, new SmartParam("@row_id", personId))
+        { }
+
+        public NGWebPersonCollection(ClientDatabaseConnection cdb, NGWebAccount account, bool loadChildren)
+            : this(cdb, account.PersonID, loadChildren)
+        { }
+    }
+
+    /// <summary>An e-mail address of a person (table nx_email_address), in the format the person reads.</summary>
+    [Serializable]
+    public class NGWebEmailAddress : NGWebObject
+    {
+        public NGWebEmailAddress()
+        {
+            EmailAddress = PersonId = string.Empty;
+            UseWhenContacting = true;
+        }
+
+        public NGWebEmailAddress(IDataReader reader)
+            : base(reader)
+        { }
+
+        public string PersonId { get; set; }
+
+        public string EmailAddress { get; set; }
+
+        public NGWebEmailFormat EmailFormat { get; set; }
+
+        public bool UseWhenContacting { get; set; }
+
+        /// <summary>The address the person's portal account was opened with.</summary>
+        public bool IsAccountEmail { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            object val = ExtractField(reader, index);
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "PERSON_ID": PersonId = Convert.ToString(val); return true;
+                case "EMAIL_ADDRESS": EmailAddress = Convert.ToString(val); return true;
+                case "EMAIL_FORMAT": EmailFormat = (NGWebEmailFormat)Convert.ToInt32(val ?? 0); return true;
+                case "USE_WHEN_CONTACTING": UseWhenContacting = Convert.ToString(val) == "Y"; return true;
+                case "ACCOUNT_EMAIL_IND": IsAccountEmail = Convert.ToString(val) == "Y"; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+    }
+
+    /// <summary>E-mail addresses: those of a person (with or without the account's own address), or a list built up by the caller.</summary>
+    [Serializable]
+    public class NGWebEmailAddressCollection : NGWebArrayList<NGWebEmailAddress>
+    {
+        public NGWebEmailAddressCollection()
+        { }
+
+        public NGWebEmailAddressCollection(ClientDatabaseConnection cdb, NGWebPerson person, bool useAccountEmail)
+            : base(cdb, "SELECT * FROM nx_email_address WHERE person_id = @person_id AND (delete_ind = 'N' OR delete_ind IS NULL)" +
+                (useAccountEmail ? "" : " AND (account_email_ind = 'N' OR account_email_ind IS NULL)") + " ORDER BY email_address",
+                new SmartParam("@person_id", person.Id))
+        { }
+
+        /// <summary>True where the list holds that address (any case) in that format.</summary>
+        public bool ContainsEmail(string emailAddress, NGWebEmailFormat format)
+        {
+            return Exists(e => e.EmailFormat == format && string.Equals((e.EmailAddress ?? "").Trim(), (emailAddress ?? "").Trim(), StringComparison.OrdinalIgnoreCase));
+        }
+    }
+
+    /// <summary>A portal account (table nx_account): its user name and the person it belongs to.</summary>
+    [Serializable]
+    public class NGWebAccount : NGWebObject
+    {
+        public NGWebAccount()
+        {
+            UserName = PersonID = string.Empty;
+        }
+
+        public NGWebAccount(IDataReader reader)
+            : base(reader)
+        { }
+
+        public string UserName { get; set; }
+
+        public string PersonID { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "USER_NAME": UserName = val; return true;
+                case "PERSON_ID": PersonID = val; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+    }
+
+    /// <summary>The accounts of a user name (any case), of an id, or of a person.</summary>
+    [Serializable]
+    public class NGWebAccountCollection : NGWebArrayList<NGWebAccount>
+    {
+        private const string SQL_BASE = "SELECT * FROM nx_account WHERE (delete_ind = 'N' OR delete_ind IS NULL) AND ";
+
+        public NGWebAccountCollection()
+        { }
+
+        public NGWebAccountCollection(ClientDatabaseConnection cdb, string userName)
+            : base(cdb, SQL_BASE + "UPPER(user_name) = UPPER(@user_name)", new SmartParam("@user_name", userName.Trim()))
+        { }
+
+        public NGWebAccountCollection(ClientDatabaseConnection cdb, Guid accountId)
+            : base(cdb, SQL_BASE + "row_id = @row_id", new SmartParam("@row_id", accountId.ToString().ToUpper()))
+        { }
+
+        public NGWebAccountCollection(ClientDatabaseConnection cdb, NGWebPerson person)
+            : base(cdb, SQL_BASE + "person_id = @person_id", new SmartParam("@person_id", person.Id))
+        { }
+    }
+}
+
+namespace GalraNo.GaldaRel.Practice
+{
+    /// <summary>A patient of a practice system without a portal person, as it is e-mailed: its name and address.</summary>
+    public interface iLegacyGaldaRelPatient
+    {
+        string LastName { get; }
+
+        string Email { get; }
+    }
+}

@@ -1,0 +1,481 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.Xml;
+using System.Xml.Serialization;
+using GalraNo.Data;
+using GalraNo.GaldaRel.Contracts;
+using GalraNo.GaldaRel.Data;
+using GalraNo.GaldaRel.Documents;
+using GalraNo.GaldaRel.Messages;
+using GalraNo.NextMD.Data;
+
+namespace GalraNo.GaldaRel.Messages
+{
+    /// <summary>
+    /// How a portal object is sent on to the other side: as an export message of its type (for the
+    /// message type GUID the handlers are registered under), holding the object as XML.
+    /// </summary>
+    public static class PortalExport
+    {
+        /// <summary>The message type GUID of the portal's message handlers.</summary>
+        public const string PortalMessageTypeGuid = "A008110D-5C45-4753-A286-0C88DAD7526A";
+
+        public static bool Export(ClientDatabaseConnection cdb, NGWebObject obj, string messageType, string nxPracticeId, NGWebObject currentUser)
+        {
+            XmlSerializer serializer = new XmlSerializer(obj.GetType());
+            string xml;
+            using (StringWriter w = new StringWriter())
+            {
+                serializer.Serialize(w, obj);
+                xml = w.ToString();
+            }
+            GaldaRelExportMessage msg = new GaldaRelExportMessage
+            {
+                MessageTypeGUID = PortalMessageTypeGuid,
+                Type = messageType,
+                NXPracticeGUID = nxPracticeId,
+                Message = xml
+            };
+            bool saved = msg.Save(cdb, currentUser);
+            obj.LastErrorMessage = msg.LastErrorMessage;
+            return saved;
+        }
+    }
+}
+
+namespace GalraNo.GaldaRel.Practice
+{
+    public enum GaldaRelObjectNoteTypes
+    {
+        Patient = 0
+    }
+
+    /// <summary>A note on an object (a patient...), added on the server and sent to the site as ADD_NOTE.</summary>
+    [Serializable]
+    public class GaldaRelObjectNote : NGWebObject
+    {
+        public GaldaRelObjectNote()
+        {
+            Text = string.Empty;
+        }
+
+        public string Text { get; set; }
+
+        public GaldaRelObjectNoteTypes Type { get; set; }
+
+        public bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser, NGWebObject practice)
+        {
+            return PortalExport.Export(cdb, this, "ADD_NOTE", practice.Id, currentUser);
+        }
+    }
+
+    /// <summary>A request to enrol made by a patient on the portal (table nx_enroll_request), sent to the site as SELF_ENRL.</summary>
+    [Serializable]
+    public class GaldaRelPatientDrivenEnrollRequest : NGWebObject
+    {
+        public GaldaRelPatientDrivenEnrollRequest()
+        {
+            TempPersonId = NxPracticeId = string.Empty;
+        }
+
+        public GaldaRelPatientDrivenEnrollRequest(IDataReader reader)
+            : base(reader)
+        { }
+
+        public GaldaRelPatientDrivenEnrollRequest(ClientDatabaseConnection cdb, Guid requestId)
+            : this()
+        {
+            NGWebArrayList<GaldaRelPatientDrivenEnrollRequest> rows = new NGWebArrayList<GaldaRelPatientDrivenEnrollRequest>(cdb,
+                "SELECT * FROM nx_enroll_request WHERE row_id = @row_id", new SmartParam("@row_id", requestId.ToString().ToUpper()));
+            if (rows.Count == 0)
+                throw new Exception("No enrollment request " + requestId);
+            Id = rows[0].Id;
+            TempPersonId = rows[0].TempPersonId;
+            NxPracticeId = rows[0].NxPracticeId;
+        }
+
+        /// <summary>The person the portal holds for the patient until the practice links one.</summary>
+        public string TempPersonId { get; set; }
+
+        public string NxPracticeId { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "TEMP_PERSON_ID": TempPersonId = val; return true;
+                case "NX_PRACTICE_ID": NxPracticeId = val; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return PortalExport.Export(cdb, this, "SELF_ENRL", NxPracticeId, currentUser);
+        }
+    }
+}
+
+namespace GalraNo.GaldaRel.Appointments
+{
+    /// <summary>A patient's request for an appointment (table nx_appointment_request), sent to the site as APT_REQ.</summary>
+    [Serializable]
+    public class GaldaRelAppointmentRequest : NGWebObject
+    {
+        private const string SQL_SELECT = "SELECT * FROM nx_appointment_request WHERE row_id = @row_id";
+
+        public GaldaRelAppointmentRequest()
+        {
+            PatientId = NxPracticeId = RequestText = string.Empty;
+        }
+
+        public GaldaRelAppointmentRequest(IDataReader reader)
+            : base(reader)
+        { }
+
+        public GaldaRelAppointmentRequest(ClientDatabaseConnection cdb, string appointmentId)
+            : this(cdb, new NGWebArrayList<GaldaRelAppointmentRequest>(cdb, SQL_SELECT, new SmartParam("@row_id", appointmentId)), appointmentId)
+        { }
+
+        /// <summary>The request of that id made at the practice by that patient.</summary>
+        public GaldaRelAppointmentRequest(ClientDatabaseConnection cdb, string appointmentId, string nxPracticeId, string patientId)
+            : this(cdb, new NGWebArrayList<GaldaRelAppointmentRequest>(cdb, SQL_SELECT + " AND nx_practice_id = @nx_practice_id AND patient_id = @patient_id",
+                new SmartParam("@row_id", appointmentId), new SmartParam("@nx_practice_id", nxPracticeId), new SmartParam("@patient_id", patientId)), appointmentId)
+        { }
+
+        private GaldaRelAppointmentRequest(ClientDatabaseConnection cdb, NGWebArrayList<GaldaRelAppointmentRequest> rows, string appointmentId)
+            : base(rows.Count > 0 ? rows[0] : null)
+        {
+            if (rows.Count == 0)
+                throw new Exception("No appointment request " + appointmentId);
+            PatientId = rows[0].PatientId;
+            NxPracticeId = rows[0].NxPracticeId;
+            RequestText = rows[0].RequestText;
+        }
+
+        public string PatientId { get; set; }
+
+        public string NxPracticeId { get; set; }
+
+        public string RequestText { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "PATIENT_ID": PatientId = val; return true;
+                case "NX_PRACTICE_ID": NxPracticeId = val; return true;
+                case "REQUEST_TEXT": RequestText = val; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return PortalExport.Export(cdb, this, "APT_REQ", NxPracticeId, currentUser);
+        }
+    }
+
+    /// <summary>An answer to an appointment request (who answered and the text), sent to the site as APT_RESP.</summary>
+    [Serializable]
+    public class GaldaRelAppointmentResponse : NGWebObject
+    {
+        public GaldaRelAppointmentResponse()
+        {
+            RequestId = NxPracticeId = Originator = Message = string.Empty;
+        }
+
+        public GaldaRelAppointmentResponse(GaldaRelAppointmentRequest request)
+            : this()
+        {
+            RequestId = request.Id;
+            NxPracticeId = request.NxPracticeId;
+        }
+
+        public string RequestId { get; set; }
+
+        public string NxPracticeId { get; set; }
+
+        public string Originator { get; set; }
+
+        public string Message { get; set; }
+
+        public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return PortalExport.Export(cdb, this, "APT_RESP", NxPracticeId, currentUser);
+        }
+    }
+
+    /// <summary>An appointment of the practice system (table nx_appointment) as it is queued to a site.</summary>
+    [Serializable]
+    public class EPMAppointment : QueuedMessage
+    {
+        public EPMAppointment()
+        {
+            AppointmentId = PersonId = Description = string.Empty;
+        }
+
+        public string AppointmentId { get; set; }
+
+        public string PersonId { get; set; }
+
+        public DateTime AppointmentDate { get; set; }
+
+        public string Description { get; set; }
+    }
+
+    /// <summary>The appointments of the session's environment.</summary>
+    public class EPMAppointmentData : ZENDAVODataLayerBase
+    {
+        public EPMAppointmentData(ISession session, IConfigurationProvider configProvider, ISessionProvider sessionState)
+            : base(session, configProvider, sessionState)
+        { }
+
+        /// <summary>The appointment of that id at the practice; an exception where there is none.</summary>
+        public EPMAppointment FetchAppointmentById(string appointmentId, string nxPracticeId)
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+            using (IDataReader reader = cdb.Query("SELECT row_id, person_id, appt_date, description FROM nx_appointment WHERE row_id = @row_id AND nx_practice_id = @nx_practice_id",
+                CommandBehavior.Default, new SmartParam("@row_id", appointmentId), new SmartParam("@nx_practice_id", nxPracticeId)))
+            {
+                if (!reader.Read())
+                    throw new Exception("No appointment " + appointmentId);
+                return new EPMAppointment
+                {
+                    AppointmentId = reader.GetValue(0).ToString(),
+                    PersonId = Convert.ToString(reader.GetValue(1)),
+                    AppointmentDate = reader.IsDBNull(2) ? DateTime.MinValue : Convert.ToDateTime(reader.GetValue(2)),
+                    Description = Convert.ToString(reader.GetValue(3)),
+                    NxPracticeId = nxPracticeId
+                };
+            }
+        }
+    }
+}
+
+namespace GalraNo.GaldaRel.Communications
+{
+    /// <summary>A portal mail between a patient and a practice (table nx_communication).</summary>
+    [Serializable]
+    public class GaldaRelCommunication : NGWebObject
+    {
+        public GaldaRelCommunication()
+        {
+            NxPracticeId = PersonId = Subject = Body = string.Empty;
+        }
+
+        public GaldaRelCommunication(IDataReader reader)
+            : base(reader)
+        { }
+
+        public GaldaRelCommunication(ClientDatabaseConnection cdb, string communicationId)
+            : this()
+        {
+            NGWebArrayList<GaldaRelCommunication> rows = new NGWebArrayList<GaldaRelCommunication>(cdb,
+                "SELECT * FROM nx_communication WHERE row_id = @row_id", new SmartParam("@row_id", communicationId));
+            if (rows.Count == 0)
+                throw new Exception("No communication " + communicationId);
+            GaldaRelCommunication c = rows[0];
+            Id = c.Id; Name = c.Name; NxPracticeId = c.NxPracticeId; PersonId = c.PersonId; Subject = c.Subject; Body = c.Body;
+        }
+
+        public string NxPracticeId { get; set; }
+
+        public string PersonId { get; set; }
+
+        public string Subject { get; set; }
+
+        public string Body { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "NX_PRACTICE_ID": NxPracticeId = val; return true;
+                case "PERSON_ID": PersonId = val; return true;
+                case "SUBJECT": Subject = val; return true;
+                case "BODY": Body = val; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+    }
+}
+
+namespace GalraNo.GaldaRel.Medications
+{
+    /// <summary>A medication of a renewal request (table nx_med_renewal_item).</summary>
+    [Serializable]
+    public class MedicationRenewalItem : NGWebObject
+    {
+        public MedicationRenewalItem()
+        {
+            MedicationName = string.Empty;
+        }
+
+        public MedicationRenewalItem(IDataReader reader)
+            : base(reader)
+        { }
+
+        public string MedicationName { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            if (reader.GetName(index).Trim().ToUpper() == "MEDICATION_NAME")
+            {
+                MedicationName = Convert.ToString(ExtractField(reader, index));
+                return true;
+            }
+            return base.SetValue(index, ref reader);
+        }
+    }
+
+    /// <summary>A patient's request to renew medications (table nx_med_renewal), with its medications once loaded.</summary>
+    [Serializable]
+    public class MedicationRenewalTransaction : NGWebObject
+    {
+        public MedicationRenewalTransaction()
+        {
+            NXPracticeGUID = NXPatientId = AltPharmacyId = string.Empty;
+            Items = new List<MedicationRenewalItem>();
+        }
+
+        public MedicationRenewalTransaction(IDataReader reader)
+            : base(reader)
+        {
+            Items = new List<MedicationRenewalItem>();
+        }
+
+        public string NXPracticeGUID { get; set; }
+
+        public string NXPatientId { get; set; }
+
+        /// <summary>The pharmacy the patient asked for instead of the usual one.</summary>
+        public string AltPharmacyId { get; set; }
+
+        public List<MedicationRenewalItem> Items { get; set; }
+
+        public void LoadChildren(ClientDatabaseConnection cdb)
+        {
+            Items = new NGWebArrayList<MedicationRenewalItem>(cdb, "SELECT * FROM nx_med_renewal_item WHERE renewal_id = @renewal_id ORDER BY medication_name",
+                new SmartParam("@renewal_id", Id));
+        }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "NX_PRACTICE_ID": NXPracticeGUID = val; return true;
+                case "NX_PATIENT_ID": NXPatientId = val; return true;
+                case "ALT_PHARMACY_ID": AltPharmacyId = val; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+    }
+
+    /// <summary>The renewal request of an id.</summary>
+    [Serializable]
+    public class MedRenewalTransCollection : NGWebArrayList<MedicationRenewalTransaction>
+    {
+        public MedRenewalTransCollection()
+        { }
+
+        public MedRenewalTransCollection(ClientDatabaseConnection cdb, string renewalRequestId)
+            : base(cdb, "SELECT * FROM nx_med_renewal WHERE row_id = @row_id", new SmartParam("@row_id", renewalRequestId))
+        { }
+    }
+}
+
+namespace GalraNo.GaldaRel.Documents
+{
+    /// <summary>That a patient's document was read, and by whom and when; sent to the site as DOC_HIST.</summary>
+    [Serializable]
+    public class GaldaRelDocumentAction : NGWebObject
+    {
+        public GaldaRelDocumentAction()
+        {
+            EMRDocId = NxDocId = NxPracticeId = ReadbyId = PersonId = string.Empty;
+        }
+
+        public string EMRDocId { get; set; }
+
+        public string NxDocId { get; set; }
+
+        public string NxPracticeId { get; set; }
+
+        public string ReadbyId { get; set; }
+
+        public string PersonId { get; set; }
+
+        public DateTime ReadWhen { get; set; }
+
+        public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return PortalExport.Export(cdb, this, "DOC_HIST", NxPracticeId, currentUser);
+        }
+    }
+
+    /// <summary>The file of a document: its name, type and when it was uploaded.</summary>
+    [Serializable]
+    public class GaldaRelDocumentFile : NGWebObject
+    {
+        public GaldaRelDocumentFile()
+        {
+            DocGuid = string.Empty;
+        }
+
+        public string DocGuid { get; set; }
+
+        public DateTime DateUploaded { get; set; }
+
+        public DocumentTypes FileType { get; set; }
+    }
+
+    /// <summary>A document of a patient at a practice.</summary>
+    [Serializable]
+    public class GaldaRelPatientDocument : NGWebObject
+    {
+        public GaldaRelPatientDocument()
+        {
+            DocGuid = NXPatientID = NXPracticeId = string.Empty;
+        }
+
+        public string DocGuid { get; set; }
+
+        public string NXPatientID { get; set; }
+
+        public string NXPracticeId { get; set; }
+
+        public DateTime DateUploaded { get; set; }
+
+        /// <summary>The document type of a file extension (any case, with or without the dot); TXT where none matches.</summary>
+        public static DocumentTypes ResolveFileType(string extension)
+        {
+            string ext = (extension ?? string.Empty).Trim().TrimStart('.').ToUpper();
+            switch (ext)
+            {
+                case "JPG":
+                case "JPEG": return DocumentTypes.JPEG;
+                case "TIF": return DocumentTypes.TIFF;
+            }
+            DocumentTypes type;
+            if (Enum.TryParse(ext, out type) && Enum.IsDefined(typeof(DocumentTypes), type))
+                return type;
+            return DocumentTypes.TXT;
+        }
+    }
+
+    /// <summary>A document uploaded for a patient: the file and the patient's document record, under one id.</summary>
+    [Serializable]
+    public class GaldaRelPatientDocumentTransaction : NGWebObject
+    {
+        public GaldaRelDocumentFile Document { get; set; }
+
+        public GaldaRelPatientDocument PatientDocument { get; set; }
+    }
+}
