@@ -226,6 +226,9 @@ namespace GalraNo.GaldaRel.Appointments
         public DateTime AppointmentDate { get; set; }
 
         public string Description { get; set; }
+
+        /// <summary>The person's first and last name, where the fetch reads them.</summary>
+        public string PatientName { get; set; }
     }
 
     /// <summary>The appointments of the session's environment.</summary>
@@ -250,6 +253,31 @@ namespace GalraNo.GaldaRel.Appointments
                     PersonId = Convert.ToString(reader.GetValue(1)),
                     AppointmentDate = reader.IsDBNull(2) ? DateTime.MinValue : Convert.ToDateTime(reader.GetValue(2)),
                     Description = Convert.ToString(reader.GetValue(3)),
+                    NxPracticeId = nxPracticeId
+                };
+            }
+        }
+
+        /// <summary>
+        /// The appointment of that id at the practice while it is not cancelled, with its patient's name; an
+        /// exception where there is none.
+        /// </summary>
+        public EPMAppointment FetchScheduledAppointment(string appointmentId, string nxPracticeId)
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+            using (IDataReader reader = cdb.Query("SELECT a.row_id, a.person_id, a.appt_date, a.description, p.first_name, p.last_name FROM nx_appointment a " +
+                "LEFT JOIN person p ON p.person_id = a.person_id WHERE a.row_id = @row_id AND a.nx_practice_id = @nx_practice_id AND a.cancel_ind = 'N'",
+                CommandBehavior.Default, new SmartParam("@row_id", appointmentId), new SmartParam("@nx_practice_id", nxPracticeId)))
+            {
+                if (!reader.Read())
+                    throw new Exception("No scheduled appointment " + appointmentId);
+                return new EPMAppointment
+                {
+                    AppointmentId = reader.GetValue(0).ToString(),
+                    PersonId = Convert.ToString(reader.GetValue(1)),
+                    AppointmentDate = reader.IsDBNull(2) ? DateTime.MinValue : Convert.ToDateTime(reader.GetValue(2)),
+                    Description = Convert.ToString(reader.GetValue(3)),
+                    PatientName = (Convert.ToString(reader.GetValue(4)) + " " + Convert.ToString(reader.GetValue(5))).Trim(),
                     NxPracticeId = nxPracticeId
                 };
             }

@@ -102,7 +102,7 @@ namespace GalraNo.GaldaRel.FootHold.Managers
                 {
                     Logger.Info(Session.LogTargetName, string.Format("Creating Client Enrollment Record for person number: {0}, Practice Id: {1}", personNumber, nxPracticeId));
 
-                    using (GaldaRel.Data.ClientDatabaseConnection conn = new GaldaRel.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
+                    using (NextMD.Data.ClientDatabaseConnection conn = new NextMD.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
                     {
 
                         PatientPortalAPIEnrollment apienrolment = new PatientPortalAPIEnrollment(conn, personNumber, siteId, personNumber, nxPracticeId);
@@ -144,7 +144,7 @@ namespace GalraNo.GaldaRel.FootHold.Managers
                 {
                     Logger.Info(Session.LogTargetName, string.Format("Creating patient Record for firstname: {0}, lastname: {1},practiceid: {2}", firstname, lastname, nxPracticeId));
 
-                    using (GaldaRel.Data.ClientDatabaseConnection conn = new GaldaRel.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
+                    using (NextMD.Data.ClientDatabaseConnection conn = new NextMD.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
                     {
 
                        PatientPortalAPIEnrollment apienrolment = new PatientPortalAPIEnrollment(conn, externalId, extsysId, siteId, nxPracticeId, firstname, lastname, dob, phone, gender, userid);
@@ -186,7 +186,7 @@ namespace GalraNo.GaldaRel.FootHold.Managers
                 {
                     Logger.Info(Session.LogTargetName, string.Format("Creating Client Enrollment Record for external id: {0}, Practice Id: {1}", externalId, nxPracticeId));
 
-                    using (GaldaRel.Data.ClientDatabaseConnection conn = new GaldaRel.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
+                    using (NextMD.Data.ClientDatabaseConnection conn = new NextMD.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
                     {
 
                       PatientPortalAPIEnrollment apienrolment = new PatientPortalAPIEnrollment(conn, externalId, siteId);
@@ -243,7 +243,7 @@ namespace GalraNo.GaldaRel.FootHold.Managers
             {
                 Logger.Info(Session.LogTargetName, string.Format("Creating Client Enrollment Record for external id: {0}, Practice Id: {1}", externalId, nxPracticeId));
 
-                using (GaldaRel.Data.ClientDatabaseConnection conn = new GaldaRel.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
+                using (NextMD.Data.ClientDatabaseConnection conn = new NextMD.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
                 {
 
                     PatientPortalAPIEnrollment apienrolment = new PatientPortalAPIEnrollment(conn, externalId, siteId,true);
@@ -299,7 +299,7 @@ namespace GalraNo.GaldaRel.FootHold.Managers
             {
                 Logger.Info(Session.LogTargetName, string.Format("Creating Client Enrollment Record for external id: {0}, Practice Id: {1}, dob: {2}", externalId, nxPracticeId,dob));
 
-                using (GaldaRel.Data.ClientDatabaseConnection conn = new GaldaRel.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
+                using (NextMD.Data.ClientDatabaseConnection conn = new NextMD.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
                 {
 
                     PatientPortalAPIEnrollment apienrolment = new PatientPortalAPIEnrollment(conn, externalId, siteId,dob,bUseDOB);
@@ -355,7 +355,7 @@ namespace GalraNo.GaldaRel.FootHold.Managers
             {
                 Logger.Info(Session.LogTargetName, string.Format("Creating Client Enrollment Record for external id: {0}, Practice Id: {1}, dob: {2}", externalId, nxPracticeId,dob));
 
-                using (GaldaRel.Data.ClientDatabaseConnection conn = new GaldaRel.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
+                using (NextMD.Data.ClientDatabaseConnection conn = new NextMD.Data.ClientDatabaseConnection(ConfigurationProvider.ConnectionInformation(Session.Environment)))
                 {
 
                     PatientPortalAPIEnrollment apienrolment = new PatientPortalAPIEnrollment(conn, externalId, siteId, dob, bUseDOB);

@@ -105,7 +105,8 @@ AssertDisposed();
                     var header = request.Headers.GetHeader<EndpointHeader>(typeof(EndpointHeader).Name, "http://www.galrano.com/Research/Foothold");
                     var proxyAddr = new System.ServiceModel.EndpointAddress(GetAppTierAddress(header.Name));
                     Logger.Info(_LogTarget, "Proxy Address : " + proxyAddr.Uri.ToString());
-                    using (var proxy = ChannelFactory<IForwardingService>.CreateChannel(new System.ServiceModel.NetTcpBinding(SecurityMode.None), proxyAddr))
+                    var proxy = ChannelFactory<IForwardingService>.CreateChannel(new System.ServiceModel.NetTcpBinding(SecurityMode.None), proxyAddr);
+                    using ((IDisposable)proxy)
                     {
                         try
                         {

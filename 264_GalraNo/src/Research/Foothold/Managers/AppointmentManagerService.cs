@@ -314,7 +314,8 @@ namespace GalraNo.Research.Foothold.Managers
                         {
                             // Audit uses the same connection entry that CreateTask uses.
                             OdbcDataSourceEntry dse = this.ConfigurationProvider.ConnectionInformation(this.Session.Environment);
-                            Audit audit = Audit.GetInstance();
+                            // GalraNo.Audit (the audit client's namespace) hides the simple name.
+                            GalraNo.GaldaRel.Auditing.Audit audit = GalraNo.GaldaRel.Auditing.Audit.GetInstance();
                             audit.SetContext(result.EPMEnterpriseId,
                                              result.EPMPracticeId,
                                              dse.Dsn,
@@ -343,6 +344,8 @@ namespace GalraNo.Research.Foothold.Managers
                     ExceptionHandler.HandleException(
                         ex,
                         Session.LogTargetName);
+                    // The contract is not built yet when booking fails: the error goes back in a new one.
+                    resultContract = new ApptBookResponseContract(new AppointmentBookingResponse());
                     resultContract.Data.ResultCode = 
                         AppointmentBookingResponse.ResultCodeValue.DataSourceCommunicationFailure;
                     resultContract.Data.ResultMessage = 
@@ -433,6 +436,8 @@ namespace GalraNo.Research.Foothold.Managers
                     ExceptionHandler.HandleException(
                         ex,
                         Session.LogTargetName);
+                    // The contract is not built yet when booking fails: the error goes back in a new one.
+                    resultContract = new ApptBookResponseContract(new AppointmentBookingResponse());
                     resultContract.Data.ResultCode =
                         AppointmentBookingResponse.ResultCodeValue.DataSourceCommunicationFailure;
                     resultContract.Data.ResultMessage =
@@ -521,6 +526,8 @@ namespace GalraNo.Research.Foothold.Managers
                     ExceptionHandler.HandleException(
                         ex,
                         Session.LogTargetName);
+                    // The contract is not built yet when booking fails: the error goes back in a new one.
+                    resultContract = new ApptBookResponseContract(new AppointmentBookingResponse());
                     resultContract.Data.ResultCode =
                         AppointmentBookingResponse.ResultCodeValue.DataSourceCommunicationFailure;
                     resultContract.Data.ResultMessage =
