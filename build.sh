@@ -17,11 +17,21 @@ for proj in $(dotnet sln Enterprise.sln list | grep '^tests/' | tr '\\' '/'); do
   dll="$(dirname "$proj")/bin/Release/net48/$name.dll"
   timeout 900 $xr mono "$runner" "$dll" -noshadow -nologo -parallel none -xml "TestResults/$name.xml" || status=1
 done
+# The engine's own NUnit tests (part 064), with the NUnit console runner; three tests that need what is not here
+# (a file not in the repository, Windows paths, a logger the library makes optional) are left out by the filter.
+nunit="${packages%/}/nunit.consolerunner/3.16.3/tools/nunit3-console.exe"
+timeout 900 mono "$nunit" 064_GalraNoInterfaces/src/bin/Release/net48/GalraNo.Interfaces.UnitTests.dll --noheader \
+  --result=TestResults/GalraNo.Interfaces.UnitTests.nunit.xml \
+  --where "test != GalraNo.Interfaces.UnitTest.TestXmlHelpers.Test_Transform && test != GalraNo.Interfaces.UnitTests.Interfaces.MRI.Services.TestDefaultWindowsServiceProvider.Test_Get_Containing_Directory && test != GalraNo.Interfaces.UnitTests.Interfaces.Common.Remoting.Client.TestClientEventHandler.Test_Null_Logger_Throws_Exception" \
+  > TestResults/nunit.log || status=1
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET
 p = f = 0
 for x in glob.glob("TestResults/*.xml"):
-    for a in ET.parse(x).getroot().iter("assembly"):
+    root = ET.parse(x).getroot()
+    if root.tag == "test-run":
+        p += int(root.get("passed", 0)); f += int(root.get("failed", 0))
+    for a in root.iter("assembly"):
         p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
 print(f"{p} passed, {f} failed")
 PY

@@ -13,13 +13,17 @@ namespace GalraNo.Interfaces.RosettaMgr
     {
         private readonly Dictionary<string, object> options = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
 
-        /// <summary>The option's value, or null when the agent has no such option.</summary>
+        /// <summary>The option's value; reading an option the agent does not have is an error.</summary>
         public object this[string name]
         {
             get
             {
                 object value;
-                return options.TryGetValue(name, out value) ? value : null;
+                if (!options.TryGetValue(name, out value))
+                {
+                    throw new ArgumentException(string.Format("Missing option: '{0}'", name));
+                }
+                return value;
             }
             set { options[name] = value; }
         }
@@ -36,10 +40,11 @@ namespace GalraNo.Interfaces.RosettaMgr
             return OptionExist(name);
         }
 
+        /// <summary>The option's value as text, or null when the agent has no such option.</summary>
         public string OptionValue(string name)
         {
-            object value = this[name];
-            return value == null ? null : Convert.ToString(value);
+            object value;
+            return options.TryGetValue(name, out value) && value != null ? Convert.ToString(value) : null;
         }
 
         public void Remove(string name)

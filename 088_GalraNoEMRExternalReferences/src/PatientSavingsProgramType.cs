@@ -20,6 +20,18 @@ namespace GalraNo.EMR.ExternalReferences
         /// <summary>
         /// ePro Coupon
         /// </summary>
-        eCoupon
+        eCoupon,
+        /// <summary>
+        /// Savings program (a program without payment notes)
+        /// </summary>
+        SAVINGS,
+        /// <summary>
+        /// Script guide (a program with payment notes)
+        /// </summary>
+        SCRIPTGUIDE,
+        /// <summary>
+        /// e-coupon that needs no enrollment (printed without a confirmation)
+        /// </summary>
+        ECOUPON_WITHOUT_ENROLLMENT
     }
 }

@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;
 using System.IO;
 using System.Windows.Forms;
 
-using DORDEREXAmyuni;
+using static DORDEREX.Stress.DORDEREXAmyuni;
 
 namespace DORDEREX.Stress
 {

@@ -702,7 +702,7 @@ namespace DORDEREX.Stress
 
 		public void SetLeadStatus(ECG_LEAD_STATUS Stat)
 		{
-			if (Stat == ECG_LEAD_STATUS.PROBLEM)
+			if (Stat == ECG_LEAD_STATUS.LEAD_OFF)
 			{
 				LeadLabel.BackColor = Color.Red;
 				LeadLabel.ForeColor = Color.White;

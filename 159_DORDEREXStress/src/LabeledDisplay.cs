@@ -16,6 +16,7 @@ namespace DORDEREX.Stress
 		DefiniteOrTypical,
 		ProbableOrAtypical,
 		NonCardiacPain,
+		NotAvailable,
 	}
 
 	/// <summary>

@@ -6,7 +6,8 @@ namespace DORDEREX.Stress
 	{
 		Unspecified,
 		Male,
-		Female
+		Female,
+		NotAvailable
 	}
 
 	[Serializable()]
@@ -14,42 +15,8 @@ namespace DORDEREX.Stress
 	{
 		Unknown,
 		No,
-		Yes
-	}
-
-	[Serializable()]
-	public enum PhysicalActivity
-	{
-		Unknown,
-		Inactive,
-		Active
-	}
-
-	[Serializable()]
-	public enum RestingEcgStatus
-	{
-		Unknown,
-		Normal,
-		AbnormalExcludable,
-		NonExcludable
-	}
-
-	[Serializable()]
-	public enum EstrogenStatus
-	{
-		Unknown,
-		Postmenopausal,
-		NotPostMenopausal
-	}
-
-	[Serializable()]
-	public enum AnginaHistory
-	{
-		Unknown,
-		No,
-		Suspected,
-		Known,
-		KnownFailed
+		Yes,
+		FactorNotAvailable
 	}
 
 	/// <summary>

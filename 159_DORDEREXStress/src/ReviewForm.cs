@@ -7,7 +7,7 @@ using System.Windows.Forms;
 using C1.Win.C1Chart;
 using System.IO;
 using System.Text;
-using DORDEREXAmyuni;
+using static DORDEREX.Stress.DORDEREXAmyuni;
 
 namespace DORDEREX.Stress
 {

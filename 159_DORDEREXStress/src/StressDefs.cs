@@ -28,7 +28,12 @@ namespace DORDEREX.Stress
 			///<summary>Lead V5</summary>
 			V5, 
 			///<summary>Lead V6</summary>
-			V6
+			V6,
+			///<summary>Number of standard leads</summary>
+			NUM_STD_12_LEADS,
+			MAX_LEADS = NUM_STD_12_LEADS,
+			LEAD_I = I, LEAD_II = II, LEAD_III = III, LEAD_aVR = aVR, LEAD_aVL = aVL, LEAD_aVF = aVF,
+			LEAD_V1 = V1, LEAD_V2 = V2, LEAD_V3 = V3, LEAD_V4 = V4, LEAD_V5 = V5, LEAD_V6 = V6
 	};
 
 	/// <summary>

@@ -46,11 +46,11 @@ namespace DORDEREX.Stress
 			}
 			else //simple leads
 			{
-				if (m_CurrentProfile.MiscSettings.RtLeadGroup == (int)SIMPLE_LEADS.CHEST_LEADS)
+				if (m_CurrentProfile.MiscSettings.RtLeadGroup == (int)STD_RT_LEADS.STD_CHEST_LEADS)
 				{
 					m_FreezeCtrl.ShowChestLeads();
 				}
-				else if (m_CurrentProfile.MiscSettings.RtLeadGroup == (int)SIMPLE_LEADS.LIMB_LEADS)
+				else if (m_CurrentProfile.MiscSettings.RtLeadGroup == (int)STD_RT_LEADS.STD_LIMB_LEADS)
 				{
 					m_FreezeCtrl.ShowLimbLeads();
 				}
@@ -152,7 +152,7 @@ namespace DORDEREX.Stress
 
 			switch(m_CurrentProfile.TestType)
 			{
-				case TestType.Exercise:
+				case TestType.Treadmill:
 					if (m_IsDemoMode)
 					{
 						// Demo mode builds a treadmill thread with no device type on port 0, so no

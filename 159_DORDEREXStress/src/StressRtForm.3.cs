@@ -22,7 +22,7 @@ namespace DORDEREX.Stress
 		/// </summary>
 		delegate void DeviceTypeErrorDelegate(IQmarkDeviceType strDeviceType);
 		delegate void NoPrinterDelegate();
-		delegate void PhaseStageDelegate(PHASE Phase, int PhaseSeconds, string strStage, int StageSeconds);
+		delegate void PhaseStageDelegate(PhaseType Phase, int PhaseSeconds, string strStage, int StageSeconds);
 
 		/// <summary>
 		/// Sampling thread body. It reads samples until the thread base reports ending, then
@@ -372,8 +372,8 @@ namespace DORDEREX.Stress
 
 			if (NumElectrodesOff != 0)
 			{
-				if (m_LeadOffDetect.GetLeadStatus(STD_12_LEADS.I) == ECG_LEAD_STATUS.ECG_ON
-					|| m_LeadOffDetect.GetLeadStatus(STD_12_LEADS.II) == ECG_LEAD_STATUS.ECG_ON)
+				if (m_LeadOffDetect.GetLeadStatus(STD_12_LEADS.I) == ECG_LEAD_STATUS.LEAD_ON
+					|| m_LeadOffDetect.GetLeadStatus(STD_12_LEADS.II) == ECG_LEAD_STATUS.LEAD_ON)
 				{
 					for (int i = 0; i < 8; i++)
 						Sample.SetStoredSampleFromIdx(0, i);
@@ -385,7 +385,7 @@ namespace DORDEREX.Stress
 					int j = 2;
 					for (int i = 6; i <= NUM_FUNCTION_KEYS; i++)
 					{
-						if (m_LeadOffDetect.GetLeadStatus((STD_12_LEADS)i) == ECG_LEAD_STATUS.ECG_ON)
+						if (m_LeadOffDetect.GetLeadStatus((STD_12_LEADS)i) == ECG_LEAD_STATUS.LEAD_ON)
 						{
 							Sample.SetStoredSampleFromIdx(0, j);
 						}

@@ -50,7 +50,7 @@ namespace DORDEREX.Stress
                   ref m_DiastolicBP, ref eDiaQual);
                if (bOk == true)
                {
-                  if (eSysQual == BpReadingQuality.ReadingValid)
+                  if (eSysQual == BpReadingQuality.ReadingOk)
                   {
                      UpdateBpDisplays(false);
                   }

@@ -718,11 +718,11 @@ namespace DORDEREX.Stress {
 			// The same RtLeadGroup value is read both as a standard and as a CAB lead group.
 			SetLeadGroup((STD_RT_LEADS)m_CurrentProfile.MiscSettings.RtLeadGroup, (CAB_RT_LEADS)m_CurrentProfile.MiscSettings.RtLeadGroup);
 			ChangeAverageBeatDisplays();
-            if (m_CurrentProfile.MiscSettings.RtLeadGroup == (int)STD_RT_LEADS.CHEST_LEADS)
+            if (m_CurrentProfile.MiscSettings.RtLeadGroup == (int)STD_RT_LEADS.STD_CHEST_LEADS)
             {
                 m_FreezeCtrl.ShowChestLeads();
             }
-            else if (m_CurrentProfile.MiscSettings.RtLeadGroup == (int)STD_RT_LEADS.LIMB_LEADS)
+            else if (m_CurrentProfile.MiscSettings.RtLeadGroup == (int)STD_RT_LEADS.STD_LIMB_LEADS)
             {
                 m_FreezeCtrl.ShowLimbLeads();
             }

@@ -132,7 +132,5 @@ namespace DORDEREX.Stress
 		}
 
 		private delegate void ProcKeyDelegate();
-		private delegate void ProcAvgBeatDelegate(AvgBeat Ab);
-		private delegate void StringParamDelegate(string strMsg);
 	}
 }

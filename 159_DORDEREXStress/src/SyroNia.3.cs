@@ -4,9 +4,8 @@ namespace DORDEREX.Stress
     /// None is the only member, so every ergometer value is None.
     /// </summary>
     internal enum ErgometerType { None }
-    public enum EstrogenStatus { Unknown, Positive, Negative };
+    public enum EstrogenStatus { Unknown, Positive, Negative, NotAvailable };
     internal enum GRID_COLOR { BLACK, RED, GREEN }
-    public enum Gender { Unspecified, Male, Female }
     internal enum IQmarkDeviceType { Unknown_Device, PC_ECG_I, IQmark_PC_ECG_II, IQmark_USB_ECG, IQmark_Spirometer }
     internal interface IScrollNotify
     {
@@ -14,7 +13,7 @@ namespace DORDEREX.Stress
         void OnVScroll();
     }
     internal enum MuscleFilter { NoFilter, TwentyHzFilter, FortyHzFilter }
-    internal enum PhaseType { Hookup, PreExercise, Exercise, Recovery }
+    internal enum PhaseType { Uninit = -1, Hookup, PreExercise, Exercise, Recovery }
     public enum PhysicalActivity { Unknown, VeryActive, ModeratelyActive, Sendentary, VerySendentary }
     /// <summary>
     /// Only the two references are copied with the struct. Copies share the same list and table.
@@ -70,10 +69,8 @@ namespace DORDEREX.Stress
         FAST_50
      }
 
-    public enum RestingEcgStatus { Unknown, Normal, Abnormal };
+    public enum RestingEcgStatus { Unknown, Normal, Abnormal, NotAvailable };
     internal enum RhythmStripType { Manual, Timed, PreExercise, PeakExercise, Recovery }
-    public enum RiskFactorStatus { Unknown, Yes, No };
-    internal enum STD_12_LEADS { I, II, III, aVR, aVL, aVF, V1, V2, V3, V4, V5, V6 }
     /// <summary>
     /// The first four members take 0 to 3 from their position. The rest are numbered by hand, so
     /// their order here does not set their values. Together they cover 0 to 11 once each. A new

@@ -26,12 +26,22 @@ namespace GalraNo.Interfaces.Common.Remoting.Client
 
         public virtual void UpdateAgentSummary(object update)
         {
+            Trace("UpdateAgentSummary");
             ServiceWrapper.UpdateAgentSummary(update);
         }
 
         public virtual void ServiceClosing(bool initiatedByUser)
         {
+            Trace("ServiceClosing(" + initiatedByUser + ")");
             ServiceWrapper.SetServiceAsStopped(initiatedByUser);
+        }
+
+        private void Trace(string call)
+        {
+            if (Logger != null)
+            {
+                Logger.Trace("Client event from the service: " + call);
+            }
         }
 
         [SecurityPermission(SecurityAction.LinkDemand, Flags = SecurityPermissionFlag.Infrastructure)]

@@ -6,6 +6,11 @@ namespace GalraNo.Interfaces.Common.Remoting
     [Serializable]
     public class DSNSummary
     {
+        public DSNSummary()
+            : this(string.Empty, string.Empty, string.Empty)
+        {
+        }
+
         public DSNSummary(string dsn, string server, string database)
         {
             DSN = dsn;

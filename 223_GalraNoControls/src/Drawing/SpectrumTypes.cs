@@ -11,6 +11,10 @@ namespace GalraNo.Controls.Drawing
         Centered,
         CenterReverse,
         CenterWide,
-        Custom
+        Custom,
+        /// <summary>The name other callers give Centered.</summary>
+        Center = Centered,
+        /// <summary>A plain blend from corner to corner (the direction is the gradient mode's): Linear's.</summary>
+        Corner_BL_To_TR = Linear
     }
 }
