@@ -38,6 +38,12 @@ namespace GalraNo.NextMD.Core
             return GetExecutableFolder(true);
         }
 
+        /// <summary>The version of the assembly that declares the type, e.g. "2.7.1.40".</summary>
+        public static string GetAssemblyVersion(Type type)
+        {
+            return type.Assembly.GetName().Version.ToString();
+        }
+
         /// <summary>
         /// Accepts "1", "-1", "TRUE", "T", "Y" and "YES" (any case, surrounding spaces ignored) as true;
         /// anything else, null included, is false.

@@ -52,6 +52,12 @@ namespace GalraNo.NextMD.Data
         {
         }
 
+        /// <summary>The data source a configuration provider's entry names (ConnectionInformation).</summary>
+        public ClientDatabaseConnection(OdbcDataSourceEntry entry)
+            : this(entry as OdbcDataSource ?? new OdbcDataSource(entry.Dsn, entry.Uid, entry.Password), entry.IsPortalServerDB, string.Empty)
+        {
+        }
+
         public ClientDatabaseConnection(OdbcDataSource dsn, bool isServerDB)
             : this(dsn, isServerDB, string.Empty)
         {

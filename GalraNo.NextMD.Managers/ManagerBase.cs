@@ -29,5 +29,9 @@ namespace GalraNo.GaldaRel.Managers
         public ISessionProvider SessionState { get; set; }
 
         public IConfigurationProvider ConfigurationProvider { get; set; }
+
+        /// <summary>The base holds nothing to release; managers that hold resources release them in their own Dispose.</summary>
+        public void Dispose()
+        { }
     }
 }

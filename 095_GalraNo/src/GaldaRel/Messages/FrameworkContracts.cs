@@ -154,6 +154,15 @@ namespace GalraNo.GaldaRel.Contracts
     /// <summary>A running queue processor, as its host and its message processors reach it.</summary>
     public interface iQueueProcessor
     {
+        string Name { get; }
+
+        event OnQueueProcessorEvent OnEvent;
+
+        void Start();
+
+        void Stop();
+
+        string PollNow(bool ignoreNextRunTime);
     }
 
     /// <summary>A message type's processor, created by its handler for one message.</summary>
