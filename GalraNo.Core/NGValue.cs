@@ -30,6 +30,18 @@ namespace GalraNo.Core
             get { return Value == null || Value is DBNull; }
         }
 
+        /// <summary>Same as IsNull: the column held no value.</summary>
+        public bool IsDBNull
+        {
+            get { return IsNull; }
+        }
+
+        /// <summary>The raw value.</summary>
+        public object GetValue()
+        {
+            return Value;
+        }
+
         public bool IsNullOrEmpty
         {
             get { return IsNull || Value.ToString().Length == 0; }

@@ -23,6 +23,8 @@ namespace GalraNo.Shared.PermissionSets
 		const short UPDATE_BITFIELD = 4;
 		const short DELETE_BITFIELD = 8;
 		const short PRINT_BITFIELD = 16;
+		/// <summary>Permission strings a group holds: the system strings, then the template strings.</summary>
+		public const int MAX_GROUP_PERMISSIONS = (SYSTEM_TOKEN_SIZE + TEMPLATE_TOKEN_SIZE) / TOKEN_STRING_SIZE;
 
 		int m_nTemplateTokenSize;
 		ArrayList m_szSystemTokens = new ArrayList();

@@ -7,7 +7,7 @@ Imports GalraNo.Epm.Components.Reports.Columns
 Imports GalraNo.Epm.Components.Misc
 
 Partial Public Class frmRptDesigner
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
 
     Private Sub moCells_CellWritten() Handles moCells.CellWritten

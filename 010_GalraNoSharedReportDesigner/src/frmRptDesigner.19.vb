@@ -39,7 +39,7 @@ Imports GalraNo.Shared.Licensing.License
 Imports GalraNo.Shared.MemClean
 
 Partial Public Class frmRptDesigner
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
 #Region "Attributes"
 

@@ -17,7 +17,7 @@ Imports GalraNo.Epm.Components.Reports.TempTables
 Imports GalraNo.Epm.Components.Reports.Footer
 
 Partial Public Class frmRptDesigner
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
 
 #Region " "

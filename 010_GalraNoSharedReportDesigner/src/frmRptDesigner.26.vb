@@ -30,7 +30,7 @@ Imports GalraNo.Epm.Components.Reports.Sql.General
 Imports GalraNo.Epm.Components.Reports.Sql.FileMaintenance
 Imports GalraNo.Epm.Components.Reports.Sql.Ics
 Partial Public Class frmRptDesigner
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 
     Private Sub AddFilterWhere(ByVal sWhere As String, ByVal iSQL As Short, ByVal iTabType As Short)
         Dim index As Short

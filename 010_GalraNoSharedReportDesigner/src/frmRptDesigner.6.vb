@@ -9,7 +9,7 @@ Imports GalraNo.Epm.Utilities
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Public Class frmRptDesigner
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
     Private mbExportHTML As Boolean
 

@@ -32,7 +32,7 @@ Imports GalraNo.Shared.ReportLibrary
 
 #Region "frmReportDesigner Class"
 Partial Public Class frmRptDesigner
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 
 
 #Region "Main Code"

@@ -40,7 +40,7 @@ Public Class NGEPMBaseHelpForm
         ' it.
         If specialCases Is Nothing Then
             specialCases = New Dictionary(Of HelpTopicEnum, String)
-            specialCases.Add(HelpTopicEnum.Demographics837, "837_File_Creation.htm")
+            specialCases.Add(HelpTopicEnum.EightThreeSeven_837_File_Creation, "837_File_Creation.htm")
         End If
     End Sub
 
@@ -53,8 +53,8 @@ Public Class NGEPMBaseHelpForm
             helpTopicPage = value
 
             ' Topics listed in specialCases open their mapped page. All others use the enum name
-            ' plus .htm, so Demographics837 opens 837_File_Creation.htm rather than
-            ' Demographics837.htm.
+            ' plus .htm, so EightThreeSeven_837_File_Creation opens 837_File_Creation.htm rather than
+            ' EightThreeSeven_837_File_Creation.htm.
             helpPage = ConvertEnumSpecial(value)
             If helpPage = String.Empty Then
                 helpPage = value.ToString & HelpTopicExt

@@ -1,5 +1,5 @@
 Imports GalraNo.Shared.ErrorLog
-Imports GalraNo.Epm.Base.TALBETRABase
+Imports GalraNo.Epm.Base.NGEPMBase
 Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.RT.Client
 Imports GalraNo.RT.TransactionsObject
@@ -7,7 +7,7 @@ Imports GalraNo.Shared
 
 
 Partial Friend Class NGEPMCNReferralRead5010
-  Inherits GalraNo.Epm.Base.TALBETRABase
+  Inherits GalraNo.Epm.Base.NGEPMBase
 
 
 #Region "Declarations"

@@ -16,7 +16,7 @@ Imports GalraNo.Epm.Components.Images
 Imports Microsoft.VisualBasic.Compatibility
 
 Partial Friend Class NGEPMCNReferralRead5010
-	Inherits TALBETRABase
+	Inherits NGEPMBase
 	
 	
     ''' <summary>

@@ -7,7 +7,7 @@ Imports GalraNo.RT.TransactionsObject
 #End Region
 
 Friend Partial Class NGEPMCVReferralRead5010
-    Inherits TALBETRABase
+    Inherits NGEPMBase
 
 #Region "Global Variables"
 

@@ -5,7 +5,7 @@ Imports Microsoft.VisualBasic.Compatibility
 #End Region
 
 Partial Friend Class NGEPMCVReferralRead5010
-    Inherits GalraNo.Epm.Base.TALBETRABase
+    Inherits GalraNo.Epm.Base.NGEPMBase
 
 #Region "Enumerators"
 

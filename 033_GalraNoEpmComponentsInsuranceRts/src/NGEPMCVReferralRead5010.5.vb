@@ -12,7 +12,7 @@ Imports GalraNo.Epm.Base
 #End Region
 
 Partial Friend Class NGEPMCVReferralRead5010
-    Inherits TALBETRABase
+    Inherits NGEPMBase
 
 #Region " Class Variables "
 

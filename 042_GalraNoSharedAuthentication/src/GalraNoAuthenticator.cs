@@ -115,11 +115,11 @@ namespace GalraNo.Shared.Authentication
     public AuthenticatorResult Validate(string sUserName, string sPwd, string sPracticeID)
     {
       var ngToken = new ZENREROUserAccessToken();
-      // Only APS_OK counts as success; every other verification code becomes the same generic
+      // Only VALIDATION_SUCCESSFUL counts as success; every other verification code becomes the same generic
       // failure below.
       var eVerifyRes = ngToken.VerifyUser(sUserName, sPwd, sPracticeID, true);
 
-      if (eVerifyRes == ZENREROUserAccessToken.USER_VALIDATION_ERROR_CODES.APS_OK)
+      if (eVerifyRes == ZENREROUserAccessToken.USER_VALIDATION_ERROR_CODES.VALIDATION_SUCCESSFUL)
       {
         // When a user was supplied up front, the security service must report that same user ID,
         // so a valid login for another account is rejected.

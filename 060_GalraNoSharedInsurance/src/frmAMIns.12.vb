@@ -9,7 +9,7 @@ Imports GalraNo.[Shared].ImGear
 Imports GalraNo.Epm.Components.Odbc
 
 Partial Friend Class frmAMIns
-	Inherits TALBETRABaseForm
+	Inherits NGEPMBaseForm
 
 	''' <summary>
 	''' Returns how many units of an authorization or referral have been used on charges from

@@ -1,5 +1,5 @@
 Partial Class frmAMIns
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 #Region "Windows Form Designer generated code "
 	Public WithEvents txtActivateDate As GalraNo.Epm.Components.UI.MITAREXDateCombo
 	Public WithEvents txtExpDate As GalraNo.Epm.Components.UI.MITAREXDateCombo

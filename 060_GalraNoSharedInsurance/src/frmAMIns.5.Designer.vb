@@ -1,5 +1,5 @@
 Partial Class frmAMIns
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 #Region "Windows Form Designer generated code "
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponentPart2()
 		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmAMIns))

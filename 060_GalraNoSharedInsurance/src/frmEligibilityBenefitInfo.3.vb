@@ -1,5 +1,5 @@
 Partial Friend Class frmEligibilityBenefitInfo
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
 #Region "Initialize Spread, Load Dropdowns, Load Grid"
     Private Sub InitForm()

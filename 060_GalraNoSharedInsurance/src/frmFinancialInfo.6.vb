@@ -8,7 +8,7 @@ Imports GalraNo.Epm.Components.UI
 #End Region
 
 Partial Friend Class frmFinancialInfo
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
 
 #Region " Classwide Variables "

@@ -545,6 +545,41 @@ Partial Public Class MITAREXImages
         EncounterBadDebtZeroBalanceSmall = 696
         MessageBoxQuestionIcon = 697
         SplashScreen = 698
+
+        ' Logon, disclaimer and product logos of the sign-on screens (110)
+        BBPManager = 699
+        DISCLAIMERFORM = 700
+        DISCLAIMERFORM_CANCEL_FLY = 701
+        DISCLAIMERFORM_CANCEL_PUSH = 702
+        DISCLAIMERFORM_CANCEL_REGULAR = 703
+        DISCLAIMERFORM_OK_FLY = 704
+        DISCLAIMERFORM_OK_PUSH = 705
+        DISCLAIMERFORM_OK_REGULAR = 706
+        EnterpriseAdmin = 707
+        GalraNoEnterprise = 708
+        GalraNoEnterpriseDx = 709
+        GalraNoSystemAdmin = 710
+        LOGINLOGO = 711
+        MobileNG1stEndeavor = 712
+        NgfhmDx = 713
+        NgfhmMaint = 714
+        NgfhmMobil = 715
+        TemplateEditor = 716
+        bmpButtonImg126Hover = 717
+        bmpButtonImg126Reg = 718
+        bmpButtonImg127over = 719
+        bmpButtonImgExitHover = 720
+        bmpButtonImgExitReg = 721
+        bmpGalraNo = 722
+        bmpGalraNoNoDLL = 723
+        bmpGalraNoNoPractice = 724
+        bmpGalraNoNoPracticeNoDll = 725
+        bmpGalraNoPin = 726
+        bmpGalraNoPinNoPractice = 727
+        loginlogogalranodx = 728
+        loginlogopsr = 729
+        loginlogorptsvr = 730
+        loginlogoub = 731
     End Enum
 
     ''' <summary>

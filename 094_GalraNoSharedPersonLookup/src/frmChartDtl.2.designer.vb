@@ -6,7 +6,7 @@ Imports GalraNo.Epm.Components.UI
 #End Region
 
 Partial Friend Class frmChartDtl
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.

@@ -2,7 +2,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Imports GalraNo.Epm.Components
 
 Partial Class frmPersonLookup
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
     ''' <summary>
     ''' Sorts on header clicks and toggles the row check mark. Nothing happens on an empty list or

@@ -5,7 +5,7 @@ Imports GalraNo.Epm.Components.Odbc
 Imports GalraNo.Epm.Components.SignificantEvents
 
 Partial Friend Class frmPersonLookup
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 	Implements System.Windows.Forms.IMessageFilter
 
 

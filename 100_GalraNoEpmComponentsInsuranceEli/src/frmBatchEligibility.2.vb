@@ -8,7 +8,7 @@ Imports GalraNo.RT
 #End Region
 
 Partial Class frmBatchEligibility
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
 #Region "Variables"
 

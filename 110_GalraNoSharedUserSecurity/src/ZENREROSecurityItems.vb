@@ -5,6 +5,12 @@ Imports System.Collections.Generic
 Public Class ZENREROSecurityItems
     Inherits Dictionary(Of String, ZENREROSecurityItem)
 
+    ''' <summary>
+    ''' Permission position of the flag item whose rights sys_info.hide_enc_void_ind takes away when
+    ''' group permissions are loaded. No position for it is known here: -1 matches no item.
+    ''' </summary>
+    Public Const SECURITY_ITEM_ENC_VOID_IND As Integer = -1
+
     Public Function IsOperation(ByVal iPermPos As Integer) As Boolean
         Dim bIsOperation As Boolean
         Dim oTempItem As ZENREROSecurityItem

@@ -12,31 +12,14 @@ Partial Public Class ZENREROUserAccessToken
 
 
 #Region " Private member variables "
-    Private msUserID As String
-    Private mbEntPractCancelled As Boolean
-    Private msNGEncounterID As String
 
     'Added for external system access
-    Private msGSMNGUserID As String
-    Private msNGPersonID As String
-    Private msGSMIDChild As String
-    Private mlSessionHandleChild As Integer
-    Private msGSMIDParent As String
-    Private mlSessionHandleParent As Integer
-    Private msGSMExternalUserIDParent As String
-    Private mlExtSystemIDParent As Integer
-    Private msExtSystemOtherIDParent As String
     ''' <summary>
     ''' GetPracticeList fills these two fields, which hold the enterprise and practice the session
     ''' will use.
     ''' </summary>
     Private msGSMPracticeID As String
     Private msGSMEnterpriseID As String
-    Private msSessionAddress As String
-    Private mlTimeout As Integer
-    Private msSessionKey As String
-    Private miGSMMode As Short
-    Private msErrorMsg As String
     ' End GSM additions
 
 
@@ -336,7 +319,7 @@ Partial Public Class ZENREROUserAccessToken
         msErrorMsg = Nothing
 
         'Verify the external system exists and is active
-        If SetExternalSystem(EnumExtSystemID.PHRPrism) Then
+        If SetExternalSystem() Then
 
             sIniFile = GetIniFileName
             If sIniFile <> Nothing Then
@@ -410,7 +393,7 @@ Partial Public Class ZENREROUserAccessToken
         'Modification : Change time to seconds for default GSM Timeout
         mlTimeout = mlTimeout * 60
 
-        If miGSMMode = EnumGsmMode.Parent Or miGSMMode = EnumGsmMode.Passthrough Then
+        If miGSMMode = GSM_MODE_PARENT Or miGSMMode = GSM_MODE_MIDDLE Then
 
             'Set the key back to the client's original value
             sIniFile = GetIniFileName
@@ -425,7 +408,7 @@ Partial Public Class ZENREROUserAccessToken
             iResult = GsmInitialize(0)
             If iResult = 0 Then
 
-                iResult = GsmOpenSessionManager(msSessionAddress, EnumGsmConnectionType.PrimaryBackup, mlSessionHandleParent)
+                iResult = GsmOpenSessionManager(msSessionAddress, TCP_CONNECTION, mlSessionHandleParent)
 
                 If iResult = 0 Then
 

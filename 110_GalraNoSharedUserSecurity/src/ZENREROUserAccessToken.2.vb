@@ -317,39 +317,39 @@ Partial Public Class ZENREROUserAccessToken
     Public ReadOnly Property ProductDescription() As String Implements IUserAccessToken.ProductDescription
         Get
             Select Case meProduct
-                Case Licensing.License.Product.EHR
+                Case Licensing.License.Product.ngEMR
                     Return "EHR"
-                Case Licensing.License.Product.EPM
+                Case Licensing.License.Product.ngEPM
                     Return "EPM"
-                Case Licensing.License.Product.PDA
+                Case Licensing.License.Product.ngPDA
                     Return "PDA"
-                Case Licensing.License.Product.ICS
+                Case Licensing.License.Product.ngICS
                     Return "ICS"
-                Case Licensing.License.Product.InpClinicals
+                Case Licensing.License.Product.ngClinicals
                     Return "Inpatient Clinicals"
-                Case Licensing.License.Product.InpFinancials
+                Case Licensing.License.Product.ngFinancials
                     Return "Inpatient Financials"
-                Case Licensing.License.Product.EDR
+                Case Licensing.License.Product.ngEDR
                     Return "EDR"
                 Case Licensing.License.Product.ART
                     Return "ART"
-                Case Licensing.License.Product.BBP
+                Case Licensing.License.Product.ngBBPManager
                     Return "BBP"
-                Case Licensing.License.Product.TE
+                Case Licensing.License.Product.ngTemplateEditor
                     Return "Template Editor"
-                Case Licensing.License.Product.TIE
+                Case Licensing.License.Product.ngTemplateImportExport
                     Return "Template Import/Export"
-                Case Licensing.License.Product.Optik
+                Case Licensing.License.Product.ngOptik
                     Return "Optik"
-                Case Licensing.License.Product.FileMaintenance
+                Case Licensing.License.Product.ngFileMaintenance
                     Return "File Maintenance"
-                Case Licensing.License.Product.SystemAdmin
+                Case Licensing.License.Product.NGSystemAdmin
                     Return "System Administrator"
-                Case Licensing.License.Product.ReportServer
+                Case Licensing.License.Product.ngReportSvr
                     Return "Report Server"
-                Case Licensing.License.Product.Rosetta
+                Case Licensing.License.Product.ngRosettaHolding
                     Return "Rosetta Holding Tank"
-                Case Licensing.License.Product.GATEWAY_UTILITY
+                Case Licensing.License.Product.ngKBMUpgradeUtility
                     Return "KBM Upgrade Utility"
                 Case Else
                     Return "Undefined"

@@ -14,11 +14,9 @@ Imports GalraNo.Data
 Partial Public Class ZENREROUserAccessToken
 
     'Private types and members
-    Private meProduct As GalraNo.[Shared].Licensing.License.Product
     'System Information Group 2 permissions
 
     Private moPermissionSet As GalraNo.[Shared].PermissionSets.PermissionSet
-    Private mobjLicense As GalraNo.[Shared].Licensing.License.ZENREROLicense
 
     'MAR 4581 - Single Sign On Support
     Private Function CreateGalraNoGatewaySSOClient() As GatewaySSO.GalraNoGatewaySSOClient
@@ -293,7 +291,7 @@ Partial Public Class ZENREROUserAccessToken
 
                 mobjLicense.CoreLicenseCheck = True 'set before first call
                 'check to see if user is valid for EPM, EMR and EAS.  If so, return true
-                If mobjLicense.ValidateLoginInfo(Product.EPM, CStr(lUserID), sEnterpriseID, sPracticeID) = ZENREROLicense.ValidateLoginInfoMsg.ZENRERO_GOOD Or mobjLicense.ValidateLoginInfo(Product.EMR, CStr(lUserID), sEnterpriseID, sPracticeID) = ZENREROLicense.ValidateLoginInfoMsg.ZENRERO_GOOD Or mobjLicense.ValidateLoginInfo(Product.EAS, CStr(lUserID), sEnterpriseID, sPracticeID) = ZENREROLicense.ValidateLoginInfoMsg.ZENRERO_GOOD Then
+                If mobjLicense.ValidateLoginInfo(Product.ngEPM, CStr(lUserID), sEnterpriseID, sPracticeID) = ZENREROLicense.ValidateLoginInfoMsg.ngValidateLoginInfoMsgSuccess Or mobjLicense.ValidateLoginInfo(Product.ngEMR, CStr(lUserID), sEnterpriseID, sPracticeID) = ZENREROLicense.ValidateLoginInfoMsg.ngValidateLoginInfoMsgSuccess Or mobjLicense.ValidateLoginInfo(Product.ngEAS, CStr(lUserID), sEnterpriseID, sPracticeID) = ZENREROLicense.ValidateLoginInfoMsg.ngValidateLoginInfoMsgSuccess Then
                     bReturn = True
 
                 Else
@@ -498,10 +496,10 @@ Partial Public Class ZENREROUserAccessToken
                             iColPos = dr("seqno").GetInt32Safe()
                             If iColPos < 5 Then
                                 iColPos = iColPos - 1
-                                ePositionType = PermissionSets.PERMISSION_TOKEN_TYPE.Flags
+                                ePositionType = PermissionSets.PERMISSION_TOKEN_TYPE.SYSTEM_TOKEN
                             Else
                                 iColPos = iColPos - 5
-                                ePositionType = PermissionSets.PERMISSION_TOKEN_TYPE.Location9 'use as 0 index vs standard 1 index
+                                ePositionType = PermissionSets.PERMISSION_TOKEN_TYPE.TEMPLATE_TOKEN 'use as 0 index vs standard 1 index
                             End If
 
                             psUserTempPerms.MergePermissionString(iColPos, ePositionType, dr("info").GetString)
@@ -512,12 +510,12 @@ Partial Public Class ZENREROUserAccessToken
 
                         'for all security items, set the group portion of permissions based on security structure
                         For Each uSecItem In mcolSecurityItems.Values
-                            eSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.Flags
+                            eSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.SYSTEM_TOKEN
                             Select Case uSecItem.ItemType
                                 Case "T"
-                                    eSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.Tab
+                                    eSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.TEMPLATE_TOKEN
                                 Case "D"
-                                    eSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.Data
+                                    eSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.DOCUMENT_TOKEN
                             End Select
 
                             sGroupToken = psUserTempPerms.GetToken(eSecItemType, uSecItem.PermissionPosition)
@@ -528,14 +526,14 @@ Partial Public Class ZENREROUserAccessToken
                             Do Until uParentSecItem Is Nothing
                                 'get parent item
                                 'get the permission token as a long value
-                                eParentSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.Flags
+                                eParentSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.SYSTEM_TOKEN
                                 Select Case uParentSecItem.ItemType
                                     Case "T"
-                                        eParentSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.Tab
+                                        eParentSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.TEMPLATE_TOKEN
                                     Case "D"
-                                        eParentSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.Data
+                                        eParentSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.DOCUMENT_TOKEN
                                 End Select
-                                If IsSysInfoHideEncVoidIndSet And eParentSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.Flags And uParentSecItem.PermissionPosition = ZENREROSecurityItems.SECURITY_ITEM_ENC_VOID_IND Then
+                                If IsSysInfoHideEncVoidIndSet And eParentSecItemType = PermissionSets.PERMISSION_TOKEN_TYPE.SYSTEM_TOKEN And uParentSecItem.PermissionPosition = ZENREROSecurityItems.SECURITY_ITEM_ENC_VOID_IND Then
                                     'if the ability to view voidind encounters is set in system_info, set the parent token to 64
                                     sParentToken = 64
                                 Else
@@ -557,10 +555,10 @@ Partial Public Class ZENREROUserAccessToken
                         For iLoop = 1 To lMaxColPos
                             If iLoop < 5 Then
                                 iColPos = iLoop - 1
-                                ePositionType = PermissionSets.PERMISSION_TOKEN_TYPE.Flags
+                                ePositionType = PermissionSets.PERMISSION_TOKEN_TYPE.SYSTEM_TOKEN
                             Else
                                 iColPos = iLoop - 5
-                                ePositionType = PermissionSets.PERMISSION_TOKEN_TYPE.Location9 'use as 0 index vs standard 1 index
+                                ePositionType = PermissionSets.PERMISSION_TOKEN_TYPE.TEMPLATE_TOKEN 'use as 0 index vs standard 1 index
                             End If
 
                             moPermissionSet.MergePermissionString(iColPos, ePositionType, psUserTempPerms.GetPermissionString(iColPos, ePositionType))

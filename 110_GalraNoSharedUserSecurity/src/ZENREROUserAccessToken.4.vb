@@ -7,7 +7,6 @@ Imports System.Windows.Forms
 Partial Public Class ZENREROUserAccessToken
     Implements IUserAccessToken
 
-    Private moPermissionSet As GalraNo.[Shared].PermissionSets.PermissionSet
 
 
 #Region "Multiple Location Token Methods"
@@ -357,9 +356,9 @@ Partial Public Class ZENREROUserAccessToken
         ' Only "T" and "D" map to a token type. Any other value, "S" included, passes token type 0
         ' to the permission set. The comparison is case-sensitive.
         If sType = "T" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.TASK
+            nTokenType = PERMISSION_TOKEN_TYPE.TEMPLATE_TOKEN
         ElseIf sType = "D" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT
+            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT_TOKEN
         End If
 
         bRtn = moPermissionSet.ViewPermission(nTokenType, nPermPos)
@@ -372,9 +371,9 @@ Partial Public Class ZENREROUserAccessToken
         Dim nTokenType As PERMISSION_TOKEN_TYPE = 0
 
         If sType = "T" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.TASK
+            nTokenType = PERMISSION_TOKEN_TYPE.TEMPLATE_TOKEN
         ElseIf sType = "D" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT
+            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT_TOKEN
         End If
 
         bRtn = moPermissionSet.AddPermission(nTokenType, nPermPos)
@@ -387,9 +386,9 @@ Partial Public Class ZENREROUserAccessToken
         Dim nTokenType As PERMISSION_TOKEN_TYPE = 0
 
         If sType = "T" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.TASK
+            nTokenType = PERMISSION_TOKEN_TYPE.TEMPLATE_TOKEN
         ElseIf sType = "D" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT
+            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT_TOKEN
         End If
 
         bRtn = moPermissionSet.UpdatePermission(nTokenType, nPermPos)
@@ -402,9 +401,9 @@ Partial Public Class ZENREROUserAccessToken
         Dim nTokenType As PERMISSION_TOKEN_TYPE = 0
 
         If sType = "T" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.TASK
+            nTokenType = PERMISSION_TOKEN_TYPE.TEMPLATE_TOKEN
         ElseIf sType = "D" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT
+            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT_TOKEN
         End If
 
         bRtn = moPermissionSet.DeletePermission(nTokenType, nPermPos)
@@ -417,9 +416,9 @@ Partial Public Class ZENREROUserAccessToken
         Dim nTokenType As PERMISSION_TOKEN_TYPE = 0
 
         If sType = "T" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.TASK
+            nTokenType = PERMISSION_TOKEN_TYPE.TEMPLATE_TOKEN
         ElseIf sType = "D" Then
-            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT
+            nTokenType = PERMISSION_TOKEN_TYPE.DOCUMENT_TOKEN
         End If
 
         bRtn = moPermissionSet.PrintPermission(nTokenType, nPermPos)

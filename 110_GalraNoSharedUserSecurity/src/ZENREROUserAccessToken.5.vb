@@ -76,41 +76,41 @@ Partial Public Class ZENREROUserAccessToken
         ' For EMR, EPM and ICS without initialLogon the description stays empty. The icon block
         ' below is then skipped, and ShowInTaskbar keeps the form's own setting.
         Select Case Me.ProductType
-            Case License.Product.GalraNoEMR
+            Case License.Product.ngEMR
                 If initialLogon = True Then
                     sProductDescription = "GalraNoEMR"
                 End If
-            Case License.Product.NxtGenEpm
+            Case License.Product.ngEPM
                 If initialLogon = True Then
                     sProductDescription = "GalraNoEPM"
                 End If
-            Case License.Product.GalraNoICS
+            Case License.Product.ngICS
                 If initialLogon = True Then
                     sProductDescription = "GalraNoICS"
                 End If
-            Case License.Product.NGFileMaint
+            Case License.Product.ngFileMaintenance
                 sProductDescription = "NGFileMaint"
-            Case License.Product.TemplateImportExport
+            Case License.Product.ngTemplateImportExport
                 sProductDescription = "TemplateImportExport"
-            Case License.Product.TemplateEditor
+            Case License.Product.ngTemplateEditor
                 sProductDescription = "TemplateEditor"
-            Case License.Product.RosettaHoldingTank
+            Case License.Product.ngRosettaHolding
                 sProductDescription = "RosettaHoldingTank"
             Case License.Product.NGSystemAdmin
                 sProductDescription = "NGSystemAdmin"
-            Case License.Product.BBPManager
+            Case License.Product.ngBBPManager
                 sProductDescription = "BBPManager"
-            Case License.Product.GalraNoDashboard
+            Case License.Product.ngDashboard
                 sProductDescription = "GalraNoDashboard"
-            Case License.Product.Inpatient_Clinicals
+            Case License.Product.ngClinicals
                 sProductDescription = "Inpatient_Clinicals"
-            Case License.Product.Inpatient_Financials
+            Case License.Product.ngFinancials
                 sProductDescription = "Inpatient_Financials"
-            Case License.Product.GalraNoEPMRptSvr
+            Case License.Product.ngReportSvr
                 sProductDescription = "GalraNoEPMRptSvr"
-            Case License.Product.NGOptikClient
+            Case License.Product.ngOptik
                 sProductDescription = "NGOptikClient"
-            Case License.Product.RosettaManagementConsole
+            Case License.Product.ngRosettaMgmt
                 sProductDescription = "RosettaManagementConsole"
             Case Else
                 sProductDescription = "undefined"
@@ -155,7 +155,7 @@ Partial Public Class ZENREROUserAccessToken
             ' matters as part of the result, and the CType below is reached only when the helper
             ' is set.
             If (iCCOW_isSetContextOK And mbUseCCOW And Not mobjCCOWHelper Is Nothing) Then
-                If (CType(mobjCCOWHelper, CcowManagerInterface).ConnectionState = enumCcowConnectionState.STATE_INACTIVE) Then  ' CCOW apps are in sync
+                If (CType(mobjCCOWHelper, CcowManagerInterface).ConnectionState = enumCcowConnectionState.Idle) Then  ' CCOW apps are in sync
                     CType(mobjCCOWHelper.User, CcowContextSubject).SetContext(msUserID)
                 End If
             End If
@@ -247,43 +247,43 @@ Partial Public Class ZENREROUserAccessToken
             oFrmLogin.AssignSecObj(Me)
 
             Select Case Me.ProductType
-                Case License.Product.GalraNoEMR
+                Case License.Product.ngEMR
                     If initialLogon = True Then
                         sProductDescription = "GalraNoEMR"
                     End If
-                Case License.Product.NxtGenEpm
+                Case License.Product.ngEPM
                     If initialLogon = True Then
                         sProductDescription = "GalraNoEPM"
                     End If
-                Case License.Product.GalraNoICS
+                Case License.Product.ngICS
                     If initialLogon = True Then
                         sProductDescription = "GalraNoICS"
                     End If
-                Case License.Product.NGFileMaint
+                Case License.Product.ngFileMaintenance
                     sProductDescription = "NGFileMaint"
-                Case License.Product.TemplateImportExport
+                Case License.Product.ngTemplateImportExport
                     sProductDescription = "TemplateImportExport"
-                Case License.Product.TemplateEditor
+                Case License.Product.ngTemplateEditor
                     sProductDescription = "TemplateEditor"
-                Case License.Product.RosettaHoldingTank
+                Case License.Product.ngRosettaHolding
                     sProductDescription = "RosettaHoldingTank"
                 Case License.Product.NGSystemAdmin
                     sProductDescription = "NGSystemAdmin"
-                Case License.Product.BBPManager
+                Case License.Product.ngBBPManager
                     sProductDescription = "BBPManager"
-                Case License.Product.GalraNoDashboard
+                Case License.Product.ngDashboard
                     sProductDescription = "GalraNoDashboard"
-                Case License.Product.Inpatient_Clinicals
+                Case License.Product.ngClinicals
                     sProductDescription = "Inpatient_Clinicals"
-                Case License.Product.Inpatient_Financials
+                Case License.Product.ngFinancials
                     sProductDescription = "Inpatient_Financials"
-                Case License.Product.GalraNoEPMRptSvr
+                Case License.Product.ngReportSvr
                     sProductDescription = "GalraNoEPMRptSvr"
-                Case License.Product.NGOptikClient
+                Case License.Product.ngOptik
                     sProductDescription = "NGOptikClient"
-                Case License.Product.NGFusionForm
+                Case License.Product.ngNPD
                     sProductDescription = "FusionForm"
-                Case License.Product.NextPenPrint
+                Case License.Product.ngNPP
                     sProductDescription = "NextPenPrint"
                 Case Else
                     sProductDescription = "undefined"
@@ -322,7 +322,7 @@ Partial Public Class ZENREROUserAccessToken
                 ' until we're sure that we really want to do it.
                 Dim iCCOW_isSetContextOK As Integer = If(CcowManagerInterface.IsCcowInstalled AndAlso mbCCOWContinueAppLogonInBrokenState = False, 1, 0)
                 If (iCCOW_isSetContextOK And mbUseCCOW And Not mobjCCOWHelper Is Nothing) Then
-                    If (CType(mobjCCOWHelper, CcowManagerInterface).ConnectionState = enumCcowConnectionState.STATE_INACTIVE) Then  ' CCOW apps are in sync
+                    If (CType(mobjCCOWHelper, CcowManagerInterface).ConnectionState = enumCcowConnectionState.Idle) Then  ' CCOW apps are in sync
                         mobjCCOWHelper.User.SetContextByUserId(msUserID)
                     End If
                 End If

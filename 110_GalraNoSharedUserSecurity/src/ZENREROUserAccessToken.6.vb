@@ -19,9 +19,7 @@ Imports GalraNo.Epm.Utilities
 
 Partial Public Class ZENREROUserAccessToken
 
-    Private Const MAX_USER_GROUP_MEMBERSHIP As Int32 = 1000
 
-    Private Const USE_SINGLE_SIGN_ON As Int32 = 120
 
     ''' <summary>
     '''check if user can have access to a record for cross practice application.
@@ -209,7 +207,7 @@ Partial Public Class ZENREROUserAccessToken
         Select Case True
             Case meProduct = License.Product.Galrano,
                 meProduct = License.Product.NGA,
-                 meProduct = License.Product.Epm,
+                 meProduct = License.Product.ngEPM,
                  meProduct = License.Product.PP,
                  meProduct = License.Product.EO
             Case Else
@@ -253,7 +251,7 @@ Partial Public Class ZENREROUserAccessToken
                 If mbUseCCOW = True Then
                     WriteToLoginLogFile("Entering NGCuserAccessToken.CheckSingleSignOnPref - mbUseCCOW=True")
                     'If CCOW is on don't do single sign-on for CCOW products if we already have an open connection
-                    If mobjCCOWHelper.ConnectionState = enumCcowConnectionState.Disconnected Then 'i.e. stand alone or first starting up in ccow mode
+                    If mobjCCOWHelper.ConnectionState = enumCcowConnectionState.None Then 'i.e. stand alone or first starting up in ccow mode
                         'do not want to do the galrano single-signon if we've connected to one application in ccow mode
                         'but this round was a different application connecting.
 

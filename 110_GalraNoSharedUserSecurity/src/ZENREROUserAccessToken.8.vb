@@ -325,17 +325,17 @@ Partial Public Class ZENREROUserAccessToken
         ' A product not listed here leaves sProcName empty, so no process matches and iHwnd stays
         ' 0.
         Select Case eProduct
-            Case GalraNo.Shared.Licensing.License.Product.Epm
+            Case GalraNo.Shared.Licensing.License.Product.ngEPM
                 sProcName = "GalraNoEPM"
-            Case GalraNo.Shared.Licensing.License.Product.Emr
+            Case GalraNo.Shared.Licensing.License.Product.ngEMR
                 sProcName = "GalraNoEMR"
-            Case GalraNo.Shared.Licensing.License.Product.Ics
+            Case GalraNo.Shared.Licensing.License.Product.ngICS
                 sProcName = "GalraNoICS"
-            Case GalraNo.Shared.Licensing.License.Product.OptikClient
+            Case GalraNo.Shared.Licensing.License.Product.ngOptik
                 sProcName = "NGOptikClient"
-            Case GalraNo.Shared.Licensing.License.Product.Dashboard
+            Case GalraNo.Shared.Licensing.License.Product.ngDashboard
                 sProcName = "NGDashboard"
-            Case GalraNo.Shared.Licensing.License.Product.MeasureBuilder
+            Case GalraNo.Shared.Licensing.License.Product.ngPopHealth
                 sProcName = "MeasureBuilder"
         End Select
 

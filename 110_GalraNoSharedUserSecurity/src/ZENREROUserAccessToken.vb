@@ -77,7 +77,7 @@ Private mbPasswordExpires As Boolean
    Private mdtDateNow As Date
    Private msDayPwdExpires As String
    Private mlLoginTimeOut As Integer
-   Private maobjUserGroups() As ZENREROUserSec_SecurityGroup
+   Private maobjUserGroups(MAX_USER_GROUP_MEMBERSHIP) As ZENREROUserSec_SecurityGroup
    Private mobjLicense As GalraNo.Shared.Licensing.License.ZENREROLicense
 Private mbGotUserInfo As Boolean
 Private msPasswordMode As String
@@ -101,7 +101,7 @@ Private msPasswordMode As String
    ''' This is indexed by number and holds executable file names. See initcom for the slots used
    ''' and the minimum size they require.
    ''' </summary>
-   Private msaExecutableNames() As String
+   Private msaExecutableNames(98) As String
 
    Private mobjCCOWHelper As CcowHelper
    Private mbCCOWTerminateAppLogon As Boolean
@@ -293,8 +293,6 @@ Private msExtSystemOtherIDParent As String
 Private msExtSystemTypeParent As String
 
 Private msGSMExtSystemSetupID As String
-Private msGSMPracticeID As String                 '  CCOW facility
-Private msGSMEnterpriseID As String
 
 Private msSessionAddress As String
    Private mlSessionHandleCrypto As Integer

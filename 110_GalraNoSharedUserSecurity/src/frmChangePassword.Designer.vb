@@ -57,7 +57,7 @@
     Public WithEvents txtUserName As System.Windows.Forms.TextBox
     Public WithEvents lblUsername As System.Windows.Forms.Label
     Friend WithEvents lblDivider As System.Windows.Forms.Label
-    Friend WithEvents NgepmHelp1 As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents NgepmHelp1 As GalraNo.Epm.Components.UI.TALBETRAHelp
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.
@@ -107,7 +107,7 @@
         Me.txtUserName = New System.Windows.Forms.TextBox()
         Me.lblUsername = New System.Windows.Forms.Label()
         Me.lblDivider = New System.Windows.Forms.Label()
-        Me.NgepmHelp1 = New GalraNo.Epm.Components.UI.NGEPMHelp()
+        Me.NgepmHelp1 = New GalraNo.Epm.Components.UI.TALBETRAHelp()
         CType(Me.imgRayBans, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.lblHelpInstructions, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.lblHelpInstructionsNbr, System.ComponentModel.ISupportInitialize).BeginInit()

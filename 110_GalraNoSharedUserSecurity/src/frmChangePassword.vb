@@ -1075,7 +1075,7 @@ Friend Class frmChangePassword
                 SaveInformation = True
             End If
 
-            If moUserAccessToken.IsUserLicensedForProduct(License.Product.MClinic, License.Limit.MClinicMobileUserLimit, CInt(moUserAccessToken.UserID)) Then
+            If moUserAccessToken.IsUserLicensedForProduct(License.Product.ngMobile, License.Limit.ngMobileUser, CInt(moUserAccessToken.UserID)) Then
                 Try
                     MobileProxy.RegisterUser(CInt(moUserAccessToken.UserID))
                 Catch e As Exception

@@ -167,7 +167,7 @@ Partial Friend Class frmLogonSecure
             Select Case moUserAccessToken.ProductType
                 Case License.Product.GalraNoPLSR
                     picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.loginlogopsr)
-                Case License.Product.TemplateEditor
+                Case License.Product.ngTemplateEditor
                     picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.TemplateEditor)
                 Case License.Product.GalraNoDX
                     picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.loginlogogalranodx)
@@ -175,7 +175,7 @@ Partial Friend Class frmLogonSecure
                     picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.MobileNG1stEndeavor)
                 Case License.Product.Enterprise
                     picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.GalraNoEnterprise)
-                Case License.Product.GalraNoFileMaintenance
+                Case License.Product.ngFileMaintenance
                     ' Exact, case-sensitive match on the caption text.
                     If moUserAccessToken.LogonCaption = "GalraNo File Maintenance" Then
                         picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.loginlogoub)
@@ -189,7 +189,7 @@ Partial Friend Class frmLogonSecure
                     picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.EnterpriseAdmin)
                 Case License.Product.GalraNoEnterpriseDx
                     picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.GalraNoEnterpriseDx)
-                Case License.Product.ReportServer
+                Case License.Product.ngReportSvr
                     picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.loginlogorptsvr)
                 Case License.Product.GalraNoFamilyHealthMaintenance
                     picProduct.BackgroundImage = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.NgfhmMaint)

@@ -191,7 +191,7 @@ Partial Friend Class frmLogonSecure
                     bValid = False
                     ' The counter lives only in this form instance and is a Short.
                     miLoginAttempts += 1S
-                    LogSigEvents(EventIDConstants.INVALID_LOGIN, sDomain, sUserName, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
+                    LogSigEvents(EventIDConstants.mmSystemInvalidLoginUserPassword, sDomain, sUserName, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
 
                     ' A limit of zero or less turns the lockout off. With a limit of 3, the third
                     ' failure since the last success closes the form instead of allowing another
@@ -226,7 +226,7 @@ Partial Friend Class frmLogonSecure
                     ' Success resets the counter, so the limit counts only failures since the last
                     ' successful logon.
                     miLoginAttempts = 0S
-                    LogSigEvents(EventIDConstants.LOGIN, sFullName, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
+                    LogSigEvents(EventIDConstants.mmSystemLevelValidLogin, sFullName, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
                 End If
 
             ElseIf sPIN.Length > 0 Then
@@ -234,7 +234,7 @@ Partial Friend Class frmLogonSecure
                 If lReturnValue <> ZENREROUserAccessToken.USER_VALIDATION_ERROR_CODES.VALIDATION_SUCCESSFUL Then
                     bValid = False
                     miLoginAttempts += 1
-                    LogSigEvents(EventIDConstants.INVALID_PIN_LOGIN, Nothing, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
+                    LogSigEvents(EventIDConstants.mmSystemInvalidLoginPIN, Nothing, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
 
                     If giInvalidLoginAttempts > 0 AndAlso miLoginAttempts >= giInvalidLoginAttempts Then
                         MessageBox.Show("The number of invalid login attempts has been exceeded.", MESSAGE_BOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -264,7 +264,7 @@ Partial Friend Class frmLogonSecure
                         Exit Function
                     End If
                     miLoginAttempts = 0S
-                    LogSigEvents(EventIDConstants.LOGIN, sFullName, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
+                    LogSigEvents(EventIDConstants.mmSystemLevelValidLogin, sFullName, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
                 End If
             ElseIf sUserName.Length > 0 AndAlso sPassword.Length > 0 Then
                 lReturnValue = moUserAccessToken.VerifyUser(sUserName, sPassword, sPractId)
@@ -273,7 +273,7 @@ Partial Friend Class frmLogonSecure
                     miLoginAttempts += 1
                     ' Logs the raw text box value, untrimmed and in its typed case, unlike the
                     ' lowercased sUserName used for verification.
-                    LogSigEvents(EventIDConstants.INVALID_LOGIN, txtUserName.Text, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
+                    LogSigEvents(EventIDConstants.mmSystemInvalidLoginUserPassword, txtUserName.Text, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
 
                     If giInvalidLoginAttempts > 0 AndAlso miLoginAttempts >= giInvalidLoginAttempts Then
                         MessageBox.Show("The number of invalid login attempts has been exceeded.", MESSAGE_BOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -305,7 +305,7 @@ Partial Friend Class frmLogonSecure
                         Exit Function
                     End If
                     miLoginAttempts = 0S
-                    LogSigEvents(EventIDConstants.LOGIN, sUserName, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
+                    LogSigEvents(EventIDConstants.mmSystemLevelValidLogin, sUserName, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
                 End If
             Else
                 ' Reached outside the directory modes when there is no PIN and either the user
@@ -316,7 +316,7 @@ Partial Friend Class frmLogonSecure
                 If giInvalidLoginAttempts > 0 Then    'Log an invalid login attempt
                     ' mbPINFocused, set by the last key typed in a text box, picks which event
                     ' type is logged.
-                    If mbPINFocused = True Then LogSigEvents(EventIDConstants.INVALID_PIN_LOGIN, Nothing, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken) Else LogSigEvents(EventIDConstants.INVALID_LOGIN, txtUserName.Text, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
+                    If mbPINFocused = True Then LogSigEvents(EventIDConstants.mmSystemInvalidLoginPIN, Nothing, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken) Else LogSigEvents(EventIDConstants.mmSystemInvalidLoginUserPassword, txtUserName.Text, Nothing, sPractId, sEnterpriseId, miLoginAttempts, moUserAccessToken)
 
                     If miLoginAttempts >= giInvalidLoginAttempts Then
                         MessageBox.Show("The number of invalid login attempts has been exceeded.", MESSAGE_BOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)

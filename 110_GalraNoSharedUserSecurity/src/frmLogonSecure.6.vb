@@ -53,7 +53,7 @@ Partial Friend Class frmLogonSecure
                     ' Create a principal context using the LDAP_Domain field as the PrincipalContext domain name
                     Dim dcParsed() As String = sDomain.Split("."c)
                     Dim sDC As String = String.Empty
-                    For Each val In dcParsed
+                    For Each val As String In dcParsed
                         sDC += "dc=" & val & ","
                     Next
                     sDC = sDC.Substring(0, sDC.Length - 1)
@@ -478,7 +478,7 @@ LDAPCheckDone:
         If bAllowMultipleStationLogon = False Then
             If iStationsAlreadyLoggedIn >= 1 Then
                 MsgBox("You are trying to log on to more than one workstation or session and this is not allowed.  Please log off from the other workstation or session.", vbOKCancel + vbCritical + vbQuestion, "Multiple station logon error")
-                LogSigEvents(CInt(EventIDConstants.eMultipleLogonAttempts), sUserID, Nothing, sPracticeID, sEnterpriseID, miLoginAttempts, moUserAccessToken)
+                LogSigEvents(CInt(EventIDConstants.mmSystemMultStaNotAllowed), sUserID, Nothing, sPracticeID, sEnterpriseID, miLoginAttempts, moUserAccessToken)
                 ' already logged in
                 Return True
             Else
@@ -502,7 +502,7 @@ LDAPCheckDone:
             Else
                 If iStationsAlreadyLoggedIn > sActiveStationThreshold Then
                     MsgBox("You have hit the threshold for maximum workstation/session logons.  Please log off from on of the other workstations or sessions.", vbOKCancel + vbCritical + vbQuestion, "Multiple station logon error")
-                    LogSigEvents(CInt(EventIDConstants.eMaxLogonAttemptsReached), sUserID, Nothing, sPracticeID, sEnterpriseID, miLoginAttempts, moUserAccessToken)
+                    LogSigEvents(CInt(EventIDConstants.mmSystemMultStaLogonsExceeded), sUserID, Nothing, sPracticeID, sEnterpriseID, miLoginAttempts, moUserAccessToken)
                     'Already logged in this "simultaneous" time
                     Return True
                 Else
@@ -512,7 +512,7 @@ LDAPCheckDone:
         Else
             If iStationsAlreadyLoggedIn >= sUserActiveStationThreshold Then
                 MsgBox("You have hit the threshold for maximum workstation/session logons.  Please log off from on of the other workstations or sessions.", vbOKCancel + vbCritical + vbQuestion, "Multiple station logon error")
-                LogSigEvents(CInt(EventIDConstants.eMaxLogonAttemptsReached), sUserID, Nothing, sPracticeID, sEnterpriseID, miLoginAttempts, moUserAccessToken)
+                LogSigEvents(CInt(EventIDConstants.mmSystemMultStaLogonsExceeded), sUserID, Nothing, sPracticeID, sEnterpriseID, miLoginAttempts, moUserAccessToken)
                 'Already logged in this "simultaneous" time
                 Return True
             Else

@@ -261,7 +261,7 @@ Module modUtilityModule
             FileOpen(iFileNum, sFileName, OpenMode.Append, OpenAccess.Write, OpenShare.LockWrite)
             iErrNum = Err.Number
             If iErrNum = 0 Then
-                tmpStr = Trim(Timer)
+                tmpStr = Trim(DateAndTime.Timer)
                 If 0 < InStr(1, tmpStr, ".") And InStr(1, tmpStr, ".") < Len(tmpStr) Then
                     nonSecs = Mid(tmpStr, InStr(1, tmpStr, ".") + 1)
                 Else
@@ -337,7 +337,7 @@ Module modUtilityModule
             FileOpen(iFileNum, LoginLogPath & "GalraNoLoginLog.txt", OpenMode.Append, OpenAccess.Write, OpenShare.LockWrite)
             iErrNum = Err.Number
             If iErrNum = 0 Then
-                tmpStr = Trim(Timer)
+                tmpStr = Trim(DateAndTime.Timer)
                 If 0 < InStr(1, tmpStr, ".") And InStr(1, tmpStr, ".") < Len(tmpStr) Then
                     nonSecs = Mid(tmpStr, InStr(1, tmpStr, ".") + 1)
                 Else

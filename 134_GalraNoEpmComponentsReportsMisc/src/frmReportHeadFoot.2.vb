@@ -11,7 +11,7 @@ Imports GalraNo.Epm.Base
 Imports GalraNo.Epm.Components.UI
 
 Partial Friend Class frmReportHeadFoot
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 
 
     Public Property Dirty() As Boolean

@@ -6,7 +6,7 @@ Imports Microsoft.VisualBasic.Compatibility
 Imports VB = Microsoft.VisualBasic
 
 Partial Friend Class frmReportHeadFoot
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 	
 	''' <summary>
 	''' Fills all six lists. The four date and time lists share one pattern order, and each list

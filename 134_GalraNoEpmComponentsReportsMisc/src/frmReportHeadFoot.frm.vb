@@ -4,7 +4,7 @@ Imports GalraNo.Epm.Components.EventSettings
 Imports GalraNo.Epm.Components.Playbook
 Imports GalraNo.Epm.Components.UI
 Partial Friend Class frmReportHeadFoot
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 
     ''' <summary>
     ''' Closing the list is routed through the click handler, so a selection is passed on however

@@ -9,7 +9,7 @@ Imports GalraNo.Epm.Base.CoreEnumerations
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class frmReportHeadFoot
-	Inherits TALBETRABaseForm
+	Inherits NGEPMBaseForm
 	'---------------------------------------------------------------------------------------
 	' Module      : frmReportHeadFoot
 	' Description : form for printing header & footer on HTML & Print

@@ -149,6 +149,29 @@ Public Enum Product
     ''' Explicit value, which leaves 99 unused.
     ''' </summary>
     ngKBMUpgradeUtility = 100
+
+    ' Products the sign-on (110) names that have no ng member: 101 onward
+    ART
+    Galrano
+    NGA
+    PP
+    EO
+    Terminaltrack
+    Voice
+    Prelude
+    EOLite
+    ADMN
+    ADTR
+    SCAN
+    GalraNoPLSR
+    GalraNoDX
+    MobileNG1stEndeavor
+    Enterprise
+    EnterpriseAdmin
+    GalraNoEnterpriseDx
+    GalraNoFamilyHealthMaintenance
+    GalraNoFamilyHealthMobile
+    GalraNoFamilyHealthDx
 End Enum
 
 Public Enum LimitType

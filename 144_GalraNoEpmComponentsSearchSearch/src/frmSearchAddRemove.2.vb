@@ -6,7 +6,7 @@ Imports GalraNo.Epm.Components.Search.Search
 Imports GalraNo.Epm.Base
 
 Partial Friend Class frmSearchAddRemove
-	Inherits TALBETRABaseForm
+	Inherits NGEPMBaseForm
 #Region "Windows Form Designer generated code "
 #End Region
 	'

@@ -7,7 +7,7 @@ Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Epm.Components.UI
 
 Partial Friend Class frmSearchAddRemove
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 
     Public Sub SearchAllProviders()
 

@@ -17,7 +17,7 @@ Imports GalraNo.Epm.Base
 Imports GalraNo.Epm.Components.SignificantEvents
 
 Partial Friend Class frmSearchAddRemove
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 
     ''' <summary>
     ''' An empty available list switches the form to lab performing entities and builds the

@@ -613,7 +613,7 @@ OutOfHere:
                 End Select
                 ' mcSecurity is set only by the three-argument constructor. This path needs
                 ' it.
-                If mcSecurity.CheckModuleAddAccess(PermPosModule.cintMSTRLISTMOD) Then
+                If mcSecurity.CheckModuleAddAccess(PermPosModule.ngMasterListsSecure) Then
                     If mcMisc.ShowMessageBox("Add " & sDescription & " to the " & sMasterName & " list?", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, "") = MsgBoxResult.Ok Then
                         ' Table still holds mstr_lists from the SELECT; only Trans and the
                         ' columns change. Vars(1) through Vars(5) follow the VarColumns order.

@@ -16,7 +16,7 @@ Imports System.Drawing
 ''' a single code through SelectSingleCode.
 ''' </summary>
 Friend Class frmAuthListing
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
     Dim msPersonID As String
     Dim msInsuredPersonID As String
     Dim msPayerID As String

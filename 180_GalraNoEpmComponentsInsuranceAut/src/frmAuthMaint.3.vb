@@ -3,7 +3,7 @@ Imports GalraNo.Epm.Components.Odbc
 Imports GalraNo.Epm.Components.App
 
 Partial Friend Class frmAuthMaint
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 	
 	''' <summary>
 	''' txtNbrCodesUsed ends up holding the encounters left, not the count used, and txtUsed holds

@@ -1,5 +1,5 @@
 Partial Class frmReportFilter
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 #Region "Windows Form Designer generated code "
 	Public WithEvents txtSubTotalPrefix As System.Windows.Forms.TextBox
 	Public WithEvents chkCountRows As System.Windows.Forms.CheckBox

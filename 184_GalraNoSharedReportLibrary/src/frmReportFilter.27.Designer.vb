@@ -1,5 +1,5 @@
 Partial Friend Class frmReportFilter
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 #Region "Windows Form Designer generated code "
 	Public WithEvents _fraPANDOR_0 As System.Windows.Forms.GroupBox
 	Public WithEvents _optPOr_0 As System.Windows.Forms.RadioButton

@@ -1,5 +1,5 @@
 Partial Class frmReportFilter
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
     Public WithEvents _lblD_5 As System.Windows.Forms.Label
     Public WithEvents _lblD_6 As System.Windows.Forms.Label

@@ -1,5 +1,5 @@
 Partial Class frmReportFilter
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 #Region "Windows Form Designer generated code "
 	Public WithEvents _lblP_10 As System.Windows.Forms.Label
 	Public WithEvents _lblP_9 As System.Windows.Forms.Label

@@ -1,5 +1,5 @@
 Partial Class frmReportFilter
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
 	Public WithEvents txtCustomMoney As GalraNo.Epm.Components.UI.MITAREXMaskedCurrencyBoxExArray
 	Public WithEvents txtMFilter As Microsoft.VisualBasic.Compatibility.VB6.TextBoxArray

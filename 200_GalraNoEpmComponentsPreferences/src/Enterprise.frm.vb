@@ -11,7 +11,7 @@ Imports IDB = GalraNo.Epm.Data
 
 Partial Friend Class frmEnterprisePrefs
 #Region "Class Variables..."
-  Inherits GalraNo.Epm.Base.TALBETRABaseForm
+  Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
   Private mbDirty As Boolean
   Private mbLoading As Boolean

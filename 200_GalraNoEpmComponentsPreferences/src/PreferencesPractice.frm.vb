@@ -15,7 +15,7 @@ Imports GalraNo.Shared.MedNecAPI
 Imports GalraNo.Epm.Utilities
 
 Partial Friend Class frmPracticePrefs
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 
     'Trans Spread Options table
 

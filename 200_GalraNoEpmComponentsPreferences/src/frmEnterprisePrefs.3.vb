@@ -19,7 +19,7 @@ Imports GalraNo.Shared.Licensing
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Friend Class frmEnterprisePrefs
-	Inherits TALBETRABase.TALBETRABaseForm
+	Inherits TALBETRABase.NGEPMBaseForm
 	
 	''' <summary>
 	''' iTab is the tab page index, matching tabEntity.CurrTab. The order of calls within each case

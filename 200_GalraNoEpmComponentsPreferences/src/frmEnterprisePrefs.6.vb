@@ -11,7 +11,7 @@ Imports GalraNo.Epm.Components.WhoWhen
 ''' </summary>
 ''' <remarks></remarks>
 Partial Friend Class frmEnterprisePrefs
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 
 #Region "Form Level Variable Declarations"
 

@@ -26,7 +26,7 @@ Imports System.Threading.Thread
 #End Region
 
 Partial Friend Class frmPracticePrefs
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 
 #Region "Methods: Private"
 

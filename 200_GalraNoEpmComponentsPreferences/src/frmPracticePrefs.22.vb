@@ -11,7 +11,7 @@ Imports GalraNo.Epm.Components.UI
 Imports GalraNo.Epm.Utilities
 
 Partial Friend Class frmPracticePrefs
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
     Private Sub LoadUtilizeCreditTransCodes()
 

@@ -8,7 +8,7 @@ Imports GalraNo.Epm.Components.ListBox
 Imports GalraNo.Epm.Components.BusinessModel
 Imports GalraNo.Epm.Components.EventSettings
 Partial Friend Class frmPracticePrefs
-	Inherits TALBETRABaseForm
+	Inherits NGEPMBaseForm
 #Region "Fields"
 
     ''' <summary>

@@ -11,7 +11,7 @@ Imports GalraNo.Epm.Components.App
 Imports GalraNo.Epm.Components.EventSettings
 
 Partial Friend Class frmPracticePrefs
-	Inherits TALBETRABaseForm
+	Inherits NGEPMBaseForm
     ''' <summary>
     ''' Checks a folder path and, when create is True, offers to create it. An empty or blank path
     ''' is accepted as valid.

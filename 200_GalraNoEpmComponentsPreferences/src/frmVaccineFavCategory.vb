@@ -1,7 +1,7 @@
 Imports GalraNo.Epm.Base
 
 Partial Friend Class frmVaccineFavCategory
-    Inherits TALBETRABaseForm
+    Inherits NGEPMBaseForm
 	
     ''' <summary>
     ''' Starts at 1, so the default 0 of meReturnCode matches neither value.

@@ -1,5 +1,5 @@
 Partial Class frmReportFilter
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 	Public WithEvents pnlNumber As GalraNo.Epm.Components.UI.MITAREXPanel
 	Public WithEvents cboFromTime As GalraNo.Epm.Components.UI.MITAREXComboEx
 	Public WithEvents cboToTime As GalraNo.Epm.Components.UI.MITAREXComboEx

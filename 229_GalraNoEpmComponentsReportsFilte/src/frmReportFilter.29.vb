@@ -17,7 +17,7 @@ Imports GalraNo.Shared.Licensing
 Imports GalraNo.Epm.Components.Reports.Misc
 
 Partial Friend Class frmReportFilter
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 	
 	Private Sub lstSort_ItemClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstSort.ItemClick
 		

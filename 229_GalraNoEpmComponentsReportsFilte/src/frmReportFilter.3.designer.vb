@@ -1,7 +1,7 @@
 Imports GalraNo.Epm.Components.ListBox
 Imports GalraNo.Epm.Components.UI
 Partial Friend Class frmReportFilter
-	Inherits GalraNo.Epm.Base.TALBETRABaseForm
+	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 	
 	Public WithEvents chkTempTable As Microsoft.VisualBasic.Compatibility.VB6.CheckBoxArray
 	Public WithEvents cmdDemote As MITAREXFpBtnArray
