@@ -10,7 +10,7 @@ Imports ImageGear.ART.Forms
 Imports System.IO
 Imports GalraNo.Shared.ImGear
 Partial Friend Class frmScanner
-    Inherits GalraNo.Epm.Base.TALBETRABaseForm
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
 
 #Region " Public Properties "

@@ -75,16 +75,16 @@ namespace GalraNo.EMR.PatientEducation {
             : this(encounterID)
         {
             // An unknown or null search type falls back to Title, and an unknown language falls
-            // back to ENGLISH, so bad strings never throw.
+            // back to English, so bad strings never throw.
             PatientEducationBroswerBO.SearchType searchType = PatientEducationBroswerBO.SearchType.Title;
             if (!Enum.TryParse<PatientEducationBroswerBO.SearchType>(sSearchType, true, out searchType))
             {
                 searchType = PatientEducationBroswerBO.SearchType.Title;
             }
-            PatientEducationDocument.DocumentLanguage language = PatientEducationDocument.DocumentLanguage.ENGLISH;
+            PatientEducationDocument.DocumentLanguage language = PatientEducationDocument.DocumentLanguage.English;
             if (!Enum.TryParse<PatientEducationDocument.DocumentLanguage>(sLanguage, true, out language))
             {
-                language = PatientEducationDocument.DocumentLanguage.ENGLISH;
+                language = PatientEducationDocument.DocumentLanguage.English;
             }
             List<PatientEducationDocument.AgeGroup> searchAge = new List<PatientEducationDocument.AgeGroup>();
             // Only one age group is searched, taken from the single age string passed in.
@@ -103,10 +103,10 @@ namespace GalraNo.EMR.PatientEducation {
             {
                 searchType = PatientEducationBroswerBO.SearchType.Title;
             }
-            PatientEducationDocument.DocumentLanguage language = PatientEducationDocument.DocumentLanguage.ENGLISH;
+            PatientEducationDocument.DocumentLanguage language = PatientEducationDocument.DocumentLanguage.English;
             if (!Enum.TryParse<PatientEducationDocument.DocumentLanguage>(sLanguage, true, out language))
             {
-                language = PatientEducationDocument.DocumentLanguage.ENGLISH;
+                language = PatientEducationDocument.DocumentLanguage.English;
             }
             List<PatientEducationDocument.AgeGroup> searchAge = new List<PatientEducationDocument.AgeGroup>();
             searchAge.Add(PatientEducationDocument.GetAgeGroup(age));
@@ -150,7 +150,7 @@ namespace GalraNo.EMR.PatientEducation {
         {
             // Literal placeholder strings are passed for age and gender. They are interpreted by
             // SearchByParams, not here.
-            _advanceBrowserControl.SearchByParams(searchText, searchType, PatientEducationDocument.DocumentLanguage.ENGLISH.ToString(), "Patient Date of Birth", "Patient Gender");            
+            _advanceBrowserControl.SearchByParams(searchText, searchType, PatientEducationDocument.DocumentLanguage.English.ToString(), "Patient Date of Birth", "Patient Gender");            
         }
 
         private void OnFormLoad(object sender, EventArgs e)
@@ -209,9 +209,9 @@ namespace GalraNo.EMR.PatientEducation {
             // there, SaveAsForm runs first and the send happens only if that dialog returns OK.
             if (this.SelectedDocument != null)
             {
-                // The lookup path always uses the ENGLISH variant, whatever language is being
+                // The lookup path always uses the English variant, whatever language is being
                 // browsed.
-                string fileName = PatientEducationBroswerBO.Instance.GetDocumentFullPath(this.SelectedDocument.Filename, PatientEducationDocument.DocumentLanguage.ENGLISH);
+                string fileName = PatientEducationBroswerBO.Instance.GetDocumentFullPath(this.SelectedDocument.Filename, PatientEducationDocument.DocumentLanguage.English);
                 bool isExsits = PatientEducationBroswerBO.Instance.DoesPatientDocExistsInEncounter(_encounterID, this.SelectedDocument.IDString, fileName);
                 bool nextMdFlag = false;
                 if (!isExsits)
@@ -258,7 +258,7 @@ namespace GalraNo.EMR.PatientEducation {
         {
             if (this.SelectedDocument != null)
             {
-                string fileName = PatientEducationBroswerBO.Instance.GetDocumentFullPath(this.SelectedDocument.Filename,PatientEducationDocument.DocumentLanguage.ENGLISH);
+                string fileName = PatientEducationBroswerBO.Instance.GetDocumentFullPath(this.SelectedDocument.Filename,PatientEducationDocument.DocumentLanguage.English);
                 bool isExsits = PatientEducationBroswerBO.Instance.DoesPatientDocExistsInEncounter(_encounterID, this.SelectedDocument.IDString, fileName);
                 if (isExsits)
                 {

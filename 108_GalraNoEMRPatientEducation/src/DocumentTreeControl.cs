@@ -32,10 +32,10 @@ namespace GalraNo.EMR.PatientEducation
         {
             InitializeComponent(); 
             // The language list is filled before the change handler is attached, so the initial
-            // ENGLISH selection does not trigger a reload.
+            // English selection does not trigger a reload.
             string[] langugeNames = Enum.GetNames(typeof(PatientEducationDocument.DocumentLanguage));
             _languageComboBox.Items.AddRange(langugeNames);
-            _languageComboBox.SelectedItem = PatientEducationDocument.DocumentLanguage.ENGLISH.ToString();
+            _languageComboBox.SelectedItem = PatientEducationDocument.DocumentLanguage.English.ToString();
             _languageComboBox.SelectedIndexChanged += new EventHandler(OnSelectedLanguageChanged);
         }
 

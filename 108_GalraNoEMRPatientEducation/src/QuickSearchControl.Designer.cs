@@ -1,4 +1,3 @@
-using GalraNo.EMR.PatientEducationDbHelper;
 
 namespace GalraNo.EMR.PatientEducation
 {

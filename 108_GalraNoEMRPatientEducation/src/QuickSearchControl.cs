@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using GalraNo.EMR.PatientEducationDbHelper;
 using GalraNo.EMR.PatientEducation.Properties;
 
 namespace GalraNo.EMR.PatientEducation
@@ -24,11 +23,11 @@ namespace GalraNo.EMR.PatientEducation
         /// <summary>
         /// Holds at most one group at a time; OnAgeClicked clears it before adding.
         /// </summary>
-        private List<GalraNo.EMR.PatientEducationDbHelper.PatientEducationDocument.AgeGroup> _searchAgeGroups = new List<PatientEducationDocument.AgeGroup>();
+        private List<PatientEducationDocument.AgeGroup> _searchAgeGroups = new List<PatientEducationDocument.AgeGroup>();
         /// <summary>
-        /// Never changed in the shown code, so every search passes Unspecified.
+        /// Never changed in the shown code, so every search passes Both (no gender filter).
         /// </summary>
-        private PatientEducationDocument.PatientGender _searchGender = PatientEducationDocument.PatientGender.Unspecified;
+        private PatientEducationDocument.PatientGender _searchGender = PatientEducationDocument.PatientGender.Both;
         public event DocumentSelectedHandler DocumentSelectedEvent;
         public event DocumentChosenHandler DocumentChosenEvent;
         private DataGridViewCellStyle _invalidDocumentStyle;

@@ -1,7 +1,7 @@
-using SeekableStream = U3D.SeekableStream;
-using FormatOptions = Dwf.FormatOptions;
+using SeekableStream = App.Metadata.EndianStream;
+using FormatOptions = Codecs.FormatOptions;
 using IGFormatCommands = ImageGear.Formats.IGFormatCommands;
-using ImageFormatBase = Dwf.ImageFormatBase;
+using ImageFormatBase = Codecs.ImageFormatBase;
 using System;
 using ImGearException = ImageGear.Core.ImGearException;
 using IGSeekOrigin = ImageGear.Core.IGSeekOrigin;

@@ -1,13 +1,13 @@
-using SeekableStream = U3D.SeekableStream;
+using SeekableStream = App.Metadata.EndianStream;
 using System;
-using FormatOptions = Dwf.FormatOptions;
+using FormatOptions = Codecs.FormatOptions;
 using IGFormatCommands = ImageGear.Formats.IGFormatCommands;
 using ImGearCompressions = ImageGear.Formats.ImGearCompressions;
 using ImGearPage = ImageGear.Core.ImGearPage;
 using ImGearSavingModes = ImageGear.Formats.ImGearSavingModes;
 using ImGearSaveOptions = ImageGear.Formats.ImGearSaveOptions;
 using ImGearDocument = ImageGear.Core.ImGearDocument;
-using ImageFormatBase = Dwf.ImageFormatBase;
+using ImageFormatBase = Codecs.ImageFormatBase;
 using ImGearException = ImageGear.Core.ImGearException;
 using ImGearErrorCodes = ImageGear.Core.ImGearErrorCodes;
 using ImGearRasterPage = ImageGear.Core.ImGearRasterPage;

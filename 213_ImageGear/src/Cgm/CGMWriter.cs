@@ -3,6 +3,7 @@ using ImageGear.Core;
 using ImageGear.Vector;
 using App.VectorInterop;
 using U3D;
+using SeekableStream = App.Metadata.EndianStream;
 
 namespace Cgm
 {

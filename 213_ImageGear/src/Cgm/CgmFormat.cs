@@ -1,3 +1,5 @@
+using FormatOptions = Codecs.FormatOptions;
+using ImageFormatBase = Codecs.ImageFormatBase;
 using App.VectorInterop;
 using Dwf;
 using ImageGear.Core;
@@ -6,6 +8,7 @@ using ImageGear.Vector;
 using System;
 using System.Security.Permissions;
 using U3D;
+using SeekableStream = App.Metadata.EndianStream;
 
 namespace Cgm
 {

@@ -1,3 +1,4 @@
+using FormatOptions = Codecs.FormatOptions;
 using Dwf;
 
 namespace Cgm

@@ -6,6 +6,7 @@ namespace Cgm
     using System;
     using System.Collections;
     using U3D;
+    using SeekableStream = App.Metadata.EndianStream;
 
     internal class CgmReader : CgmDecoder
     {

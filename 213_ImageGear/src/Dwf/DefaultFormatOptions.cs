@@ -1,3 +1,4 @@
+using IGFormatOptions = Codecs.FormatOptions;
 namespace Dwf
 {
 	internal class DefaultFormatOptions : IGFormatOptions

@@ -1,3 +1,5 @@
+using FormatOptions = Codecs.FormatOptions;
+using ImageFormatBase = Codecs.ImageFormatBase;
 using App.VectorInterop;
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -7,6 +9,7 @@ using System.IO;
 using System.Security.Permissions;
 using System.Threading;
 using U3D;
+using SeekableStream = App.Metadata.EndianStream;
 
 namespace Dwf
 {

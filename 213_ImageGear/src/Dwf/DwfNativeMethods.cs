@@ -1,3 +1,4 @@
+using LibraryInfo = App.Metadata.LibraryLoader;
 using ImageGear.Core;
 using U3D;
 

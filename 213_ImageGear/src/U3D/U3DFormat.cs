@@ -1,3 +1,6 @@
+using IGFormatOptions = Codecs.FormatOptions;
+using ByteStream = App.Metadata.EndianStream;
+using BaseFmt = Codecs.ImageFormatBase;
 #pragma warning disable 1591
 
 using System;

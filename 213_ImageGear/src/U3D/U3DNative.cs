@@ -1,3 +1,4 @@
+using LibraryInfo = App.Metadata.LibraryLoader;
 using System;
 using System.Runtime.InteropServices;
 using ImageGear.Core;

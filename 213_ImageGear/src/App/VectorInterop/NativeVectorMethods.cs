@@ -10,7 +10,7 @@ namespace App.VectorInterop
 		/// The file name must stay in step with LibraryName and with every DllImport literal below.
 		/// The version string is read from the core toolkit when this type is first initialised.
 		/// </summary>
-		internal static U3D.LibraryInfo NativeLibraryInfo = new U3D.LibraryInfo("igvect17nu.dll", ImageGear.Core.ImGearVersion.VersionString);
+		internal static App.Metadata.LibraryLoader NativeLibraryInfo = new App.Metadata.LibraryLoader("igvect17nu.dll", ImageGear.Core.ImGearVersion.VersionString);
 		/// <summary>
 		/// A const is used because attribute arguments require compile-time values. The DllImport
 		/// attributes still repeat the literal, so a rename must touch every one of them.

@@ -9,6 +9,7 @@ using App.VectorInterop;
 using ImageGear.Core;
 using ImageGear.Formats;
 using U3D;
+using App.Metadata;
 
 namespace ImageGear.Vector
 {
@@ -81,7 +82,7 @@ namespace ImageGear.Vector
 		/// </remarks>
 		/// <param name="dh"><para>Device rendering parameters.</para></param>
 		[PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
-		internal override void Draw(DeviceRenderArgs dh)
+		internal override void AcceptDraw(IRenderContext dh)
 		{
 			DrawInternal(dh);
 			return;
@@ -93,7 +94,7 @@ namespace ImageGear.Vector
 		/// </remarks>
 		/// <param name="rr"><para>Rectangle parameters.</para></param>
 		[PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
-		internal override void CropToRect(RectRenderArgs rr)
+		internal override void AcceptCrop(IBoundedObject rr)
 		{
 			CropToRectInternal(rr);
 			return;
@@ -116,7 +117,7 @@ namespace ImageGear.Vector
 		/// <param name="rp"><para>Image rotation parameters object.</para></param>
 		///  
 		[PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
-		internal override void RotateImage(RotateArgs rp)
+		internal override void AcceptRotate(IRotationSettings rp)
 		{
 			RotateImageInternal(rp);
 		}
@@ -141,7 +142,7 @@ namespace ImageGear.Vector
 		/// <param name="newHeight"><para>New height in pixels.</para></param>
 		///  
 		[PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
-		internal override void ResizePage(int newWidth, int newHeight)
+		internal void ResizePage(int newWidth, int newHeight)
 		{
 			ResizePageInternal(newWidth, newHeight);
 		}
@@ -157,7 +158,7 @@ namespace ImageGear.Vector
 		/// <param name="x"><para>Horizontal offset of the upper-left corner of the crop region.</para></param>
 		/// <param name="y"><para>Vertical offset of the upper-left corner of the crop region.</para></param>
 		[PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
-		internal override void CropPage(int width, int height, int x, int y)
+		internal void CropPage(int width, int height, int x, int y)
 		{
 			CropPageInternal(width, height, x, y);
 		}
@@ -171,12 +172,12 @@ namespace ImageGear.Vector
 		// ------------------------- private & internal  implementation ------------------
 
 		#region Private and internal Methods & Properties
-		internal override bool IsTransparencySupported()
+		internal bool IsTransparencySupported()
 		{
 			return false;
 		}
 
-		internal override bool IsTransparencyActive()
+		internal bool IsTransparencyActive()
 		{
 			return false;
 		}
@@ -195,7 +196,7 @@ namespace ImageGear.Vector
 
 		// ------------------------- private & internal  implementation ------------------
 
-		private void RotateImageInternal(RotateArgs rp)
+		private void RotateImageInternal(IRotationSettings rp)
 		{
 			double scaleX = 1d;
 			double scaleY = 1d;
@@ -211,7 +212,7 @@ namespace ImageGear.Vector
 			}
 		}
 
-		private void DrawInternal(DeviceRenderArgs dh)
+		private void DrawInternal(IRenderContext dh)
 		{
 			if (vectorData != null)
 			{
@@ -234,7 +235,7 @@ namespace ImageGear.Vector
 			}
 		}
 
-		private void CropToRectInternal(RectRenderArgs rr)
+		private void CropToRectInternal(IBoundedObject rr)
 		{
 			Rectangle rect = new Rectangle(rr.Rect.Left, rr.Rect.Top, rr.Rect.Width, rr.Rect.Height);
 			if (vectorData != null)

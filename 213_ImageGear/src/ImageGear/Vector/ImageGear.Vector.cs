@@ -23,7 +23,7 @@ namespace ImageGear.Vector
         /// </summary>
         public ImGearVectorData()
         {
-            NativeVectorMethods.FormatRegistry.s("");
+            NativeVectorMethods.FormatRegistry.LoadFromDirectory("");
         }
 
         /// <summary>

@@ -139,13 +139,13 @@ namespace ImageGear.Formats.CAD
 		private static IImGearFormat CreateDwgFormatCore(string libraryPath)
 		{
 			// ensure that the native library is loaded from the specified path
-			NativeCad.NativeLoader.s(libraryPath);
+			NativeCad.NativeLoader.LoadFromDirectory(libraryPath);
 
 			// initialize the native CAD engine
 			NativeCad.CAD_init();
 
 			// ensure that the native vector library is loaded
-			NativeVectorMethods.NativeLibraryInfo.s(libraryPath);
+			NativeVectorMethods.NativeLibraryInfo.LoadFromDirectory(libraryPath);
 			// The same encoded key data goes to both native libraries; each one gets it
 			// separately.
 			NativeVectorMethods.GpbVectSetLicenseInfo(NativeVectorMethods.EncodedKeyData);
@@ -162,13 +162,13 @@ namespace ImageGear.Formats.CAD
 		private static IImGearFormat CreateDxfFormatCore(string libraryPath)
 		{
 			// ensure that the native library is loaded from the specified path
-			NativeCad.NativeLoader.s(libraryPath);
+			NativeCad.NativeLoader.LoadFromDirectory(libraryPath);
 
 			// initialize the native CAD engine
 			NativeCad.CAD_init();
 
 			// ensure that the native vector library is loaded
-			NativeVectorMethods.NativeLibraryInfo.s(libraryPath);
+			NativeVectorMethods.NativeLibraryInfo.LoadFromDirectory(libraryPath);
 			NativeVectorMethods.GpbVectSetLicenseInfo(NativeVectorMethods.EncodedKeyData);
 			NativeCad.CAD_set_license_info(NativeVectorMethods.EncodedKeyData);
 

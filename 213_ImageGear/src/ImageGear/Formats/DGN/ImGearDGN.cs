@@ -41,7 +41,7 @@ namespace ImageGear.Formats.DGN
         {
             // The native library is loaded before the licence info is set, because setting it
             // calls into that library.
-            NativeVectorMethods.NativeLibraryInfo.Load(libraryPath);
+            NativeVectorMethods.NativeLibraryInfo.LoadFromDirectory(libraryPath);
             NativeVectorMethods.GpbVectSetLicenseInfo(NativeVectorMethods.EncodedKeyData);
             return new VectorFormat();
         }

@@ -68,7 +68,7 @@ namespace ImageGear.Formats.DWF
         // helper method to CreateDWFFormat - untrusted part
         private static IImGearFormat CreateDWFFormatInternal(string libraryPath)
         {
-            NativeVectorMethods.NativeLibraryInfo.Load(libraryPath);
+            NativeVectorMethods.NativeLibraryInfo.LoadFromDirectory(libraryPath);
             NativeVectorMethods.GpbVectSetLicenseInfo(NativeVectorMethods.EncodedKeyData);
             return new DwfFormat();
         }

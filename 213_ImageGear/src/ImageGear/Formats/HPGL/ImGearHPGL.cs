@@ -80,7 +80,7 @@ namespace ImageGear.Formats.HPGL
 		private static IImGearFormat CreateHpglFormatCore(string libraryPath)
 		{
 			// ensure that the native vector library is loaded
-			NativeVectorMethods.NativeLibraryInfo.s(libraryPath);
+			NativeVectorMethods.NativeLibraryInfo.LoadFromDirectory(libraryPath);
 			// The vector library has to get its licence data before the format object that uses it
 			// is created.
 			NativeVectorMethods.GpbVectSetLicenseInfo(NativeVectorMethods.EncodedKeyData);

@@ -53,9 +53,9 @@ namespace ImageGear.Formats.U3D
 		/// </summary>
 		private static IImGearFormat Init(string libraryPath)
 		{
-			U3DNative.NativeLoader.Initialize(libraryPath);
+			U3DNative.NativeLoader.LoadFromDirectory(libraryPath);
 			U3DNative.Init();
-			NativeVectorMethods.NativeLibraryInfo.Initialize(libraryPath);
+			NativeVectorMethods.NativeLibraryInfo.LoadFromDirectory(libraryPath);
 			NativeVectorMethods.GpbVectSetLicenseInfo(NativeVectorMethods.EncodedKeyData);
 			U3DNative.SetLicenseInfo(NativeVectorMethods.EncodedKeyData);
 			return new U3DFormat();

@@ -1,0 +1,51 @@
+using GalraNo.Shared.UserSecurity;
+
+namespace GalraNo.EMR.Security
+{
+    /// <summary>
+    /// The EMR's view of the signed-in user's access token: the permission positions of the EMR screens and
+    /// operations, and a position's rights as a bit mask (VIEW_PERM | ADD_PERM | MOD_PERM | DEL_PERM | PRINT_PERM).
+    /// The program sets Instance at sign-in; with no token every right is refused.
+    /// </summary>
+    public static class SecurityHelper
+    {
+        // Rights of a position, as bits of the value GetPermission returns.
+        public const int VIEW_PERM = 1;
+        public const int ADD_PERM = 2;
+        public const int MOD_PERM = 4;
+        public const int DEL_PERM = 8;
+        public const int PRINT_PERM = 16;
+
+        /// <summary>The item type of screen (form) positions.</summary>
+        public const char SCREEN = 'S';
+
+        // Positions (security_items.perm_pos) of the EMR items.
+        public const int IDDMR_PATMAIL = 101;
+        public const int IDDMN_MAILCOMPOSE = 102;
+        public const int IDDMN_MAILDELETE = 103;
+
+        /// <summary>The signed-in user's token.</summary>
+        public static IUserAccessToken Instance { get; set; }
+
+        /// <summary>The rights the user has on the position of that item type, as a bit mask; 0 with no token.</summary>
+        public static int GetPermission(int permPos, char itemType)
+        {
+            IUserAccessToken token = Instance;
+            if (token == null)
+                return 0;
+            string type = itemType.ToString();
+            int perm = 0;
+            if (token.ViewAccess(type, permPos))
+                perm |= VIEW_PERM;
+            if (token.AddAccess(type, permPos))
+                perm |= ADD_PERM;
+            if (token.UpdateAccess(type, permPos))
+                perm |= MOD_PERM;
+            if (token.DeleteAccess(type, permPos))
+                perm |= DEL_PERM;
+            if (token.PrintAccess(type, permPos))
+                perm |= PRINT_PERM;
+            return perm;
+        }
+    }
+}
