@@ -12,6 +12,8 @@ Public Enum AlignConstants
     ' Other versions' names (070 Search.Cpt4Icd9, 035 AlertBox).
     mmLeft = Left
     cmLeftTop = Left
+    ' Another version's name (166 SystemSetup).
+    LeftTop = Left
 End Enum
 
 ''' <summary>
@@ -90,12 +92,19 @@ Public Enum ListBoxHeaderAppearance
     ' Another version's names (216 Search): no header, and raised (button) headers.
     lbHeaderNone = headerNone
     lbHeaderBeveled = headerButton
+    ' Another version's names (166 SystemSetup): unset, flat text headers, and raised headers.
+    [Default] = headerNone
+    No3D = headerText
+    Etched = headerButton
 End Enum
 
 
 Public Enum ListBoxItemStyles
     itemStyleFixed = 0
     itemStyleVariable = 1
+    ' Another version's names (166 SystemSetup): one line a row.
+    [Default] = itemStyleFixed
+    Row = itemStyleFixed
 End Enum
 
 
@@ -140,6 +149,11 @@ Public Enum ListBoxSort
     sortDscItemDataString = 11
     ' Another version's name (216 Search): the cell text, ascending.
     lbSortText = sortAscending
+    ' Another version's names (120 ProviderLookup): the cell text, ascending and descending.
+    ngLBAscending = sortAscending
+    ngLBDescending = sortDescending
+    ' Another version's name (166 SystemSetup): the cell text, ascending.
+    ecAlphabetic = sortAscending
 End Enum
 
 Public Enum ListboxNoFocusStyle
@@ -148,6 +162,8 @@ Public Enum ListboxNoFocusStyle
     noFocusNothing = 2
     ' Another version's name (216 Search): no highlight kept once focus leaves.
     lbNoHighlight = noFocusNothing
+    ' Another version's name (166 SystemSetup): the selection stays shown once focus leaves.
+    ShowInvisible = noFocusKeepSel
 End Enum
 
 Public Enum ListboxSelectStyle
@@ -155,6 +171,8 @@ Public Enum ListboxSelectStyle
     selectText = 1
     selectCell1 = 2
     selectCellCurrent = 3
+    ' Another version's name (166 SystemSetup): the whole row is highlighted.
+    FullRowHilight = selectAll
 End Enum
 
 
@@ -163,6 +181,8 @@ Public Enum ListboxTreeLineStyle
     treeShown = 1
     treeDotted = 2
     treeDotted0 = 3
+    ' Another version's name (166 SystemSetup).
+    TreeLines = treeShown
 End Enum
 
 
@@ -174,6 +194,8 @@ Public Enum ListboxButtonStyle
     buttons1 = 1
     buttonsAll = 2
     buttonAll = 2
+    ' Another version's name (166 SystemSetup): expand buttons on every parent.
+    ShowButtons = buttonsAll
 End Enum
 
 ''' <summary>
@@ -185,6 +207,9 @@ Public Enum PictureHAlignments
     Right = 3
     ' Another version's name (216 Search).
     lbCenter = Center
+    ' Another version's names (166 SystemSetup).
+    ccHLeft = Left
+    ccHRight = Right
 End Enum
 
 ''' <summary>

@@ -141,6 +141,8 @@ Public Enum HelpFileEnum
 	GalraNo_EPM = 0
 	GalraNo_ICS = 1
 	GalraNo_BBP = 2
+	' The system administration help file (166 SystemSetup).
+	SystemAdmin = 3
 End Enum
 
 ''' <summary>
@@ -218,6 +220,8 @@ Public Enum HelpTopicEnum
 
 	'Add the following to patch 4.1
     BBP_Email = 60 'TechTrak PAN-1080
+	' The security groups reference page in the system administration help (166 SystemSetup).
+	SecurityGroupsRef = 61
 End Enum
 
 ''' <summary>

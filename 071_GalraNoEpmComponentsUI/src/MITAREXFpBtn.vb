@@ -282,6 +282,8 @@ Public Class MITAREXFpBtn
 		fpAlignPictureHRight = 2
 		fpAlignPictureHLeftOfText = 3
 		fpAlignPictureHRightOfText = 4
+		' Another version's name (166 SystemSetup): no alignment set, the default.
+		ecNone = fpAlignPictureHLeft
 	End Enum
 	' The Redraw is a substitute of Microsoft Spread's Redraw property.
 	Private mbRedraw As Boolean = False

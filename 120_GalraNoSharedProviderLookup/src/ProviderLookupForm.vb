@@ -299,8 +299,8 @@ L1:     gcMisc.MMErrorMsg(Err(), TypeName(Me), "SetupResultGridExit") : Resume L
 
         'Remove the delimiter if there is one
         If InStr(1, sNPI, sDelim) > 1 Then
-            sLeftNPI = Left(sNPI, InStr(1, sNPI, sDelim) - 1)
-            sRightNPI = Right(sNPI, Len(sNPI) - InStr(1, sNPI, sDelim))
+            sLeftNPI = Strings.Left(sNPI, InStr(1, sNPI, sDelim) - 1)
+            sRightNPI = Strings.Right(sNPI, Len(sNPI) - InStr(1, sNPI, sDelim))
             sNewNPI = sLeftNPI & sRightNPI
             sNPI = sNewNPI
         End If
@@ -321,13 +321,13 @@ L1:     gcMisc.MMErrorMsg(Err(), TypeName(Me), "SetupResultGridExit") : Resume L
                 ' sTemp holds the product as text so that Left and Right can split it. For
                 ' example, 9 doubled is "18", which adds 1 and 8.
                 sTemp = CDbl(Mid(sNPI, pX - 1, 1)) * 2
-                lSum = lSum + CShort(Left(sTemp, 1))
-                If Len(sTemp) > 1 Then lSum = lSum + CShort(Right(sTemp, 1))
+                lSum = lSum + CShort(Strings.Left(sTemp, 1))
+                If Len(sTemp) > 1 Then lSum = lSum + CShort(Strings.Right(sTemp, 1))
             Next pX
 
             '#####Add in the higher value (odd place)
             If Len(sNPI) Mod 2 = 1 Then
-                lSum = lSum + CShort(Left(sNPI, 1))
+                lSum = lSum + CShort(Strings.Left(sNPI, 1))
             End If
 
             '#####Add the constant to the sum for 10 digit NPIs

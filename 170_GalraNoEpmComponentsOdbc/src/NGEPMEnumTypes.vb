@@ -14,6 +14,8 @@ Public Enum DBMSList
   eSQL = ngSqlServer
   ' Another version's name (216 Search).
   kOracle = ngOracle
+  ' Another version's name (166 SystemSetup).
+  DBMS_ORCL = ngOracle
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.

@@ -277,6 +277,10 @@ Public Enum TransTypeFormat
     ' Another version's names (005 ExternalMpi): an SSN written with its dashes, and an id written as text.
     _SSNMask = mmFormatSSNUM
     _NoLookup = mmFormatText
+    ' Another version's name (120 ProviderLookup): the state code list, shown as text.
+    StatesLookup = mmFormatText
+    ' Another version's name (166 SystemSetup): a long text column.
+    FMT_MEMO_FULL = mmFormatLongText
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -293,6 +297,11 @@ Public Enum SignatureFormat
     ' Another version's names (005 ExternalMpi) for no signature.
     None = mmSigNone
     NoSignature = mmSigNone
+    ' Another version's names (166 SystemSetup, 024 AppHelper): who changed the row and when on an
+    ' update, and who created it as well on an insert.
+    iSig = mmSigPartial
+    Old_MMddyy_hmmtt = mmSigPartial
+    iSignup = mmSigFull
 End Enum
 
 ''' <summary>

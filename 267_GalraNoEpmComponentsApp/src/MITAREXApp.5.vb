@@ -685,6 +685,29 @@ Public Enum EnterprisePreferenceKeyID
 	PersonUD14 = mmEntDefinedDemo14Caption
 	' Another version's name (005 ExternalMpi) for the enterprise's external system.
 	Enterprise_ExtSysID = mmEntExternalID
+	' Another version's names (166 SystemSetup, 024 AppHelper): the image storage path, the
+	' user-defined demographic captions and the one searched on, and the Windows account used
+	' for impersonation.
+	MIM_CACHEDIRECTORY = mmEntICSStoragePath
+	eFDMMasterFileLocation = mmEntICSStoragePath
+	UD_DEMO1 = mmEntDefinedDemo1Caption
+	UD_DEMO2 = mmEntDefinedDemo2Caption
+	UD_DEMO3 = mmEntDefinedDemo3Caption
+	UD_DEMO4 = mmEntDefinedDemo4Caption
+	UD_DEMO5 = mmEntDefinedDemo5Caption
+	UD_DEMO6 = mmEntDefinedDemo6Caption
+	UD_DEMO7 = mmEntDefinedDemo7Caption
+	UD_DEMO8 = mmEntDefinedDemo8Caption
+	UD_DEMO9 = mmEntDefinedDemo9Caption
+	UD_DEMO10 = mmEntDefinedDemo10Caption
+	UD_DEMO11 = mmEntDefinedDemo11Caption
+	UD_DEMO12 = mmEntDefinedDemo12Caption
+	UD_DEMO13 = mmEntDefinedDemo13Caption
+	UD_DEMO14 = mmEntDefinedDemo14Caption
+	UD_SEARCH_FIELD = mmEntLookupUDDemoNbr
+	BDW_NTUSER = mmEntImpersonateUserName
+	BDW_NTPASSWORD = mmEntImpersonatePassword
+	BDW_NTDOMAIN = mmEntImpersonateDomain
 End Enum
 
 ''' <summary>

@@ -1250,5 +1250,9 @@ Public Enum PreferenceKeyID As Integer
     EXTERNAL_MPI_IND = mmExternalMPIInd
     ePref_UseExtSysPract = mmOverrideEntEMPIInd
     ePref_ExternalSystemOtherMPI = mmExternalID
+    ' The practice's anesthesia specialty codes (120 ProviderLookup); blank when none are set.
+    AnesthesiaSpecialtyCodeList = 1026
+    ' Account numbers in the 3-2-4 pattern take any characters, not only digits (166 SystemSetup).
+    Extended_Account_Fields = 1027
 
 End Enum
