@@ -36,6 +36,7 @@ namespace GalraNo.Data
             m_Concurrency = concurrency;
             DatabaseClient = client;
             m_Table = new DataTable();
+            new DataSet().Tables.Add(m_Table);
             using (DBCommand cmd = client.CreateDBCommand(commandText, m_Parameters))
             {
                 DbDataAdapter adapter = ProviderFactory.CreateDataAdapter(client.DBDriverType);

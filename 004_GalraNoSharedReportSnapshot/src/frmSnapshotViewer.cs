@@ -315,7 +315,7 @@ namespace GalraNo.Shared.ReportSnapshot
             if (lvwSnapshotReports.SelectedItems.Count >= 1)
             {
                 //cheks the user permissions for deleting
-                if (moSecurity.CheckOperation(PermPosOperation.epmRPT_Delete))
+                if (moSecurity.CheckOperation(PermPosOperation.ngSnapshotDelete))
                 {
                     // Deletion happens only after an explicit Yes. No or closing the dialog leaves
                     // the list unchanged.

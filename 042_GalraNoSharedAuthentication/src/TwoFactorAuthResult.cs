@@ -46,7 +46,7 @@ namespace GalraNo.Shared.Authentication
 		/// Initializes a new instance of the TwoFactorAuthResult class for successful two factor authentication
 		/// </summary>
 		public TwoFactorAuthResult()
-			: this(null, TwoFactorAuthResultCodesEnum.SUCCESS)
+			: this((AuthenticationException)null, TwoFactorAuthResultCodesEnum.SUCCESS)
 		{
 		}
 

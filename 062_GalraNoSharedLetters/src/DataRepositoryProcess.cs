@@ -36,7 +36,7 @@ namespace GalraNo.Shared.Letters
         private string _PracticeID      = "";
         private string _EnterpriseID    = "";
         private List<string> _SourceIDs = new List<string>();
-        private List<TextField> _HeaderFields = new List<TextField>();
+        private List<TXTextControl.TextField> _HeaderFields = new List<TXTextControl.TextField>();
 
         /// <summary>
         /// MISC is required and is stored in the shared Helper. ODBC is optional, but ParseTokens
@@ -1724,7 +1724,7 @@ namespace GalraNo.Shared.Letters
             set { msTemplateSortFields = value; }
         }
 
-        public List<GalraNo.Shared.Letters.TextField> ExportHeaderFields
+        public List<TXTextControl.TextField> ExportHeaderFields
         {
             get { return _HeaderFields; }
             set { _HeaderFields = value; }

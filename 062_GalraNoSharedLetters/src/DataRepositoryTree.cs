@@ -5,7 +5,7 @@ using System.Collections.Generic;
 using System.Text;
 
 using GalraNo.Data;
-using Helper;
+using static GalraNo.Shared.Letters.Helper;
 using GalraNo.Core;
 using GalraNo.Epm.Components.Images;
 

@@ -5,7 +5,7 @@ using System.Text;
 using System.Data;
 using GalraNo.Data;
 using GalraNo.Core;
-using Utilities;
+using static GalraNo.Shared.Letters.Utilities;
 
 namespace GalraNo.Shared.Letters
 {

@@ -8,7 +8,7 @@ using GalraNo.Data.DataAccessService;
 using GalraNo.Epm.Components.Misc;
 using GalraNo.Epm.Components.Odbc;
 using GalraNo.Core;
-using GalraNo.Shared.Utilities;
+using static GalraNo.Shared.Letters.Utilities;
 
 namespace GalraNo.Shared.Letters
 {

@@ -238,14 +238,14 @@ namespace GalraNo.Shared.Letters
                 CurrentLetter.Name = tbName.Text;
                 CurrentLetter.Description = tbDescription.Text;
                 LetterRepository lr = new LetterRepository();
-                // Post and Put take a ref parameter, so a repository that reassigns it updates l,
+                // CreateLetter and UpdateLetter take a ref parameter, so a repository that reassigns it updates l,
                 // not CurrentLetter.
                 Letter l = CurrentLetter;
                 if (LetterParent.LetterModeType == LettersList.LetterMode.Create)
                 {
-                    if (!lr.Post(ref l)) MessageBox.Show("There was a problem saving the letter. If this issue persists, please contact support.", "Letter Save Failed", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    if (!lr.CreateLetter(ref l)) MessageBox.Show("There was a problem saving the letter. If this issue persists, please contact support.", "Letter Save Failed", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
-                else if (!lr.Put(ref l)) MessageBox.Show("There was a problem saving the letter. If this issue persists, please contact support.", "Letter Save Failed", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                else if (!lr.UpdateLetter(ref l)) MessageBox.Show("There was a problem saving the letter. If this issue persists, please contact support.", "Letter Save Failed", MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
             // The dialog closes whether or not the save succeeded.
             Close();

@@ -228,7 +228,7 @@ public partial class LettersList : Form
         private void SetContextMenuPermissions(int rowIndex)
         {
             //default the add permissions off the module permissions.
-            bool isAllowedToAdd = Helper.Security.CheckModuleAddAccess(PermPosModule.LetterAdmin);
+            bool isAllowedToAdd = Helper.Security.CheckModuleAddAccess(PermPosModule.ngMFLettersSecure);
 
             // A negative index means the click was not on a row, for example on an empty grid or
             // the header. In that case only New may be enabled.
@@ -708,7 +708,7 @@ public partial class LettersList : Form
         {
             // Without view access to letter types, the type editor does not open and the combo box
             // is not rebound.
-            if (!Helper.Security.CheckModuleViewAccess(PermPosModule.LetterTypes))
+            if (!Helper.Security.CheckModuleViewAccess(PermPosModule.ngMFLetterTypesSecure))
             {
                 MessageBox.Show("You do not have permission to view letter types.", "Permission Violation", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;

@@ -559,7 +559,7 @@ namespace GalraNo.Shared.Letters
 
 			// The country is looked up from the zip code itself, so the inserted separator depends
 			// on the stored data rather than on the caller.
-			DataRepositoryProcess drp = new DataRepositoryProcess(GalraNo.Epm.Data.Helper.MISC, null);
+			DataRepositoryProcess drp = new DataRepositoryProcess(Helper.MISC, null);
 			sCountry = drp.GetLetterZipCountry(zipcode);
 
 			//to handle USA or US zipcode format

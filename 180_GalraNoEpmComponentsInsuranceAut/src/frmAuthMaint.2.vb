@@ -28,11 +28,6 @@ Partial Friend Class frmAuthMaint
     Private mclstApptsPending As New MITAREXListBox
     Private pCheck As Image = New Bitmap(1, 1)
 
-    Public Enum enumAuthMode
-        Referral
-        Preauthorization
-    End Enum
-
     '' Whether we are in authorization from the referrals mode
     Public Property AuthorizationMode() As enumAuthMode
         Get

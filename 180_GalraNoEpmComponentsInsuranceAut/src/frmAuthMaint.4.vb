@@ -9,12 +9,6 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 Partial Friend Class frmAuthMaint
     Inherits NGEPMBaseForm
 
-    ''' <summary>
-    ''' Must be set before MMSetupListBoxes runs, since it chooses the caption of CPT4 column 7
-    ''' and whether the admin spread and notes are shown.
-    ''' </summary>
-    Public Property ReferralFlag As Boolean
-
 #Region "Private methods"
 
     ''' <summary>

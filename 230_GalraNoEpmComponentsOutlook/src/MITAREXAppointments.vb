@@ -97,7 +97,7 @@ Friend Class MITAREXAppointments
         ' Results are indexed (column, row), both from 1, in the order of the Columns list, so
         ' reordering that list shifts every index below.
         If lRecordCount = 1 Then
-            sText = sText & "SSN:" & vbTab & vbTab & vbTab & mcODBC.DBFormat(masLocalData(1, 1), TransTypeFormat.TRANSTYPEFORMAT_SSN, True) & vbCr
+            sText = sText & "SSN:" & vbTab & vbTab & vbTab & mcODBC.DBFormat(masLocalData(1, 1), TransTypeFormat.mmFormatSSNUM, True) & vbCr
             sText = sText & "DOB:" & vbTab & vbTab & vbTab & FormatDate(masLocalData(2, 1)) & vbCr
             sText = sText & "Sex:" & vbTab & vbTab & vbTab & masLocalData(3, 1) & vbCr
             sText = sText & "Address:" & vbTab & vbTab & masLocalData(4, 1) & vbCr
@@ -171,7 +171,7 @@ LocalError:
             ' The window is appt_date after yesterday and before today plus NumberOfDays, so 7
             ' covers today and the next six days. Only rows of type U that are not cancelled or
             ' deleted are taken. Rows are also limited to those where this resource is a member.
-            .Where = "where ap.practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and am.practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and ap.appt_id = am.appt_id and am.resource_id = '" & Replace(msResourceID, "'", "''") & "' and ap.appt_date > '" & mcODBC.DBFormat(VB6.Format(DateAdd(DateInterval.Day, -1, CDate(Mid(sToday, 5, 2) & "/" & VB.Right(sToday, 2) & "/" & VB.Left(sToday, 4))), "MM/DD/YYYY"), TransTypeFormat.TRANSTYPEFORMAT_DATE, False) & "' and ap.appt_date < '" & mcODBC.DBFormat(VB6.Format(DateAdd(DateInterval.Day, CInt(msNumberOfDays), CDate(Mid(sToday, 5, 2) & "/" & VB.Right(sToday, 2) & "/" & VB.Left(sToday, 4))), "MM/DD/YYYY"), TransTypeFormat.TRANSTYPEFORMAT_DATE, False) & "' and (ap.cancel_ind = 'N') and (ap.delete_ind = 'N') and ap.appt_type = 'U' and ap.appt_date = am.appt_date "
+            .Where = "where ap.practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and am.practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and ap.appt_id = am.appt_id and am.resource_id = '" & Replace(msResourceID, "'", "''") & "' and ap.appt_date > '" & mcODBC.DBFormat(VB6.Format(DateAdd(DateInterval.Day, -1, CDate(Mid(sToday, 5, 2) & "/" & VB.Right(sToday, 2) & "/" & VB.Left(sToday, 4))), "MM/DD/YYYY"), TransTypeFormat.mmFormatDate, False) & "' and ap.appt_date < '" & mcODBC.DBFormat(VB6.Format(DateAdd(DateInterval.Day, CInt(msNumberOfDays), CDate(Mid(sToday, 5, 2) & "/" & VB.Right(sToday, 2) & "/" & VB.Left(sToday, 4))), "MM/DD/YYYY"), TransTypeFormat.mmFormatDate, False) & "' and (ap.cancel_ind = 'N') and (ap.delete_ind = 'N') and ap.appt_type = 'U' and ap.appt_date = am.appt_date "
             .OrderBy = "order by ap.appt_date"
             hReturnCode = mcODBC.DBLoadArray(mcTrans, masData, iReturnCode, lRecordCount)
             iReturnCode = mcMisc.Process(hReturnCode)

@@ -55,7 +55,7 @@ Partial Class frmOutlook
 		Me.cboResource.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
 		Me.cboResource.BulkUpdate = False
 		Me.cboResource.CheckList = False
-		Me.cboResource.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.NG_UC_DROPDOWN
+		Me.cboResource.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
 		Me.cboResource.Indented = False
 		Me.cboResource.Location = New System.Drawing.Point(8, 22)
 		Me.cboResource.MaxDropDownLines = 8
@@ -94,7 +94,7 @@ Partial Class frmOutlook
 		Me.cboSchedule.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
 		Me.cboSchedule.BulkUpdate = False
 		Me.cboSchedule.CheckList = False
-		Me.cboSchedule.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.NG_UC_DROPDOWN
+		Me.cboSchedule.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
 		Me.cboSchedule.Indented = False
 		Me.cboSchedule.Location = New System.Drawing.Point(8, 62)
 		Me.cboSchedule.MaxDropDownLines = 8

@@ -149,8 +149,8 @@ ErrorHandler:
 		Else
 			cboSchedule.ListIndex = 0
 		End If
-		Me.HelpFile = Misc.HelpFileEnum.NG_HELP
-		Me.HelpTopic = Misc.HelpTopicEnum.LOAD_OUTLOOK
+		Me.HelpFile = Misc.HelpFileEnum.GalraNo_EPM
+		Me.HelpTopic = Misc.HelpTopicEnum.Load_Schedule
 	End Sub
 
 	''' <summary>
@@ -196,7 +196,7 @@ ErrorHandler:
 			' literals.
 			.Table = "resources r left join user_resource_preferences urp on r.practice_id = urp.practice_id and r.resource_id = urp.resource_id and urp.user_id = '" & Replace(CStr(mcMisc.User), "'", "''") & "' left join user_mstr um on r.user_id = um.user_id "
 			.Where = "Where r.practice_id = '" & Replace(CStr(mcMisc.PracticeID), "'", "''") & "'  and isnull(r.delete_ind,'') <> 'Y'"
-			If CBool(mcODBC.GetASPref(GalraNo.Epm.Components.App.PreferenceKeyID.UserPrefBasedResSched, False)) Then
+			If CBool(mcODBC.GetASPref(GalraNo.Epm.Components.App.PreferenceKeyID.mmASPreferredResourcesInd, False)) Then
 				.Where = .Where & " and r.resource_id in (select urp2.resource_id from user_resource_preferences urp2 where urp2.practice_id = r.practice_id and urp2.user_id = '" & Replace(CStr(mcMisc.User), "'", "''") & "')"
 			End If
 			' Resources without a user preference sort last through the 9999 sequence, then by
