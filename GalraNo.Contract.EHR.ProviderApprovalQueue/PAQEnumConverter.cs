@@ -10,6 +10,11 @@ namespace GalraNo.Contract.EHR.ProviderApprovalQueue
             return (char)itemType;
         }
 
+        public static char ToChar(DateTimeSortType sortType)
+        {
+            return (char)sortType;
+        }
+
         public static char ToChar(SignOffStatus status)
         {
             return (char)status;

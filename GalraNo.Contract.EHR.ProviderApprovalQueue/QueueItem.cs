@@ -31,6 +31,8 @@ namespace GalraNo.Contract.EHR.ProviderApprovalQueue
         public int PermPos { get; set; }
         public bool IsCompleted { get; set; }
         public bool IsRestricted { get; set; }
+        /// <summary>Whether the user's rights on the item's kind let them see it (before the patient's privacy is applied).</summary>
+        public bool HasViewPermission { get; set; }
         public string PracticeId { get; set; }
         public string PracticeName { get; set; }
         public int PrivacyLevel { get; set; }

@@ -7,6 +7,10 @@ namespace GalraNo.Contract.EHR.ProviderApprovalQueue
     {
         public string AuthorName { get; set; }
         public string CommentText { get; set; }
+        /// <summary>Whether a delegate made the comment for the provider.</summary>
+        public bool DelegateIndicator { get; set; }
+        /// <summary>The provider the comment was made for; null where none.</summary>
+        public Guid? ProviderId { get; set; }
         public DateTime CreatedDateTime { get; set; }
         /// <summary>The zone's name as text (comments read back from stored text).</summary>
         public string CreatedTimeZone { get; set; }

@@ -18,11 +18,19 @@ namespace GalraNo.EMR.Security
 
         /// <summary>The item type of screen (form) positions.</summary>
         public const char SCREEN = 'S';
+        public const char FORMNAME = SCREEN;
+
+        /// <summary>The item type of document security levels.</summary>
+        public const char DOCUMENT = 'D';
 
         // Positions (security_items.perm_pos) of the EMR items.
         public const int IDDMR_PATMAIL = 101;
         public const int IDDMN_MAILCOMPOSE = 102;
         public const int IDDMN_MAILDELETE = 103;
+        public const int PAQ_LAB = 104;
+        public const int IDDMR_IMAGE = 105;
+        public const int IDDMR_PATIENT_REPORTS = 106;
+        public const int IDDMR_HIEDOCUMENTS = 107;
 
         /// <summary>The signed-in user's token.</summary>
         public static IUserAccessToken Instance { get; set; }
@@ -46,6 +54,17 @@ namespace GalraNo.EMR.Security
             if (token.PrintAccess(type, permPos))
                 perm |= PRINT_PERM;
             return perm;
+        }
+
+        /// <summary>
+        /// The rights the user has on a document of that security level (a DOCUMENT position); a document with no
+        /// level (0) is open to every right. The creating application does not change the rights.
+        /// </summary>
+        public static int GetDocumentPermission(int docPermPos, string appCreatedBy)
+        {
+            if (docPermPos <= 0)
+                return VIEW_PERM | ADD_PERM | MOD_PERM | DEL_PERM | PRINT_PERM;
+            return GetPermission(docPermPos, DOCUMENT);
         }
     }
 }

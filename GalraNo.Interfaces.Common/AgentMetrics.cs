@@ -12,5 +12,17 @@ namespace GalraNo.Interfaces.Common
         public AgentMetrics()
         {
         }
+
+        /// <summary>Messages the agent handled successfully.</summary>
+        public int SuccessCount { get; set; }
+
+        /// <summary>Messages the agent parked in the holding tank.</summary>
+        public int HoldingTankCount { get; set; }
+
+        /// <summary>Messages the agent failed on.</summary>
+        public int FailedCount { get; set; }
+
+        /// <summary>How long the agent has been running.</summary>
+        public TimeSpan UpTime { get; set; }
     }
 }

@@ -173,6 +173,18 @@ namespace GalraNo.NextMD.Core
             return string.Empty;
         }
 
+        /// <summary>The file the site's contact details are kept in on this machine, beside the executable.</summary>
+        public static string ContactInfoFileName
+        {
+            get { return GetExecutableFolder() + "ZENDAVOContactInfo.xml"; }
+        }
+
+        /// <summary>Keeps the site's contact details (as XML) on this machine.</summary>
+        public static void SaveContactInfo(string contactInfoXml)
+        {
+            File.WriteAllText(ContactInfoFileName, contactInfoXml ?? string.Empty);
+        }
+
         /// <summary>
         /// Folder of the Rosetta interface components for a database version: "Rosetta\&lt;version&gt;"
         /// under the executable's folder where it exists, else "Rosetta".

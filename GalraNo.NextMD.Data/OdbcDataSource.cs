@@ -73,6 +73,8 @@ namespace GalraNo.GaldaRel.Data
             UseWindowsAuthentication = src.UseWindowsAuthentication;
             IsProductionDatabase = src.IsProductionDatabase;
             IsSelected = src.IsSelected;
+            Description = src.Description;
+            DatabaseType = src.DatabaseType;
         }
 
         public string DatabaseName { get; set; }
@@ -84,6 +86,12 @@ namespace GalraNo.GaldaRel.Data
         public bool IsProductionDatabase { get; set; }
 
         public bool IsSelected { get; set; }
+
+        /// <summary>The data source's description, as its ODBC entry gives it.</summary>
+        public string Description { get; set; }
+
+        /// <summary>The ODBC driver the data source uses.</summary>
+        public string DatabaseType { get; set; }
 
         public object Clone()
         {
@@ -139,11 +147,26 @@ namespace GalraNo.GaldaRel.Data
             }
         }
 
-        private void AddSource(string dsn, string database, string server)
+        /// <summary>How many of the data sources are selected.</summary>
+        public int NumberSelected
+        {
+            get
+            {
+                int n = 0;
+                foreach (OdbcDataSource ds in Values)
+                    if (ds.IsSelected)
+                        n++;
+                return n;
+            }
+        }
+
+        private void AddSource(string dsn, string database, string server, string description, string driver)
         {
             OdbcDataSource ds = new OdbcDataSource(dsn);
             ds.DatabaseName = database ?? string.Empty;
             ds.DatabaseServer = server ?? string.Empty;
+            ds.Description = description ?? string.Empty;
+            ds.DatabaseType = driver ?? string.Empty;
             base[dsn.Trim().ToUpper()] = ds;
         }
 
@@ -159,7 +182,9 @@ namespace GalraNo.GaldaRel.Data
                     {
                         AddSource(dsn,
                             key == null ? null : Convert.ToString(key.GetValue("Database")),
-                            key == null ? null : Convert.ToString(key.GetValue("Server")));
+                            key == null ? null : Convert.ToString(key.GetValue("Server")),
+                            key == null ? null : Convert.ToString(key.GetValue("Description")),
+                            Convert.ToString(sources.GetValue(dsn)));
                     }
                 }
             }
@@ -172,6 +197,8 @@ namespace GalraNo.GaldaRel.Data
             string section = null;
             string database = null;
             string server = null;
+            string description = null;
+            string driver = null;
             foreach (string raw in File.ReadAllLines(path))
             {
                 string line = raw.Trim();
@@ -180,10 +207,12 @@ namespace GalraNo.GaldaRel.Data
                 if (line.StartsWith("[") && line.EndsWith("]"))
                 {
                     if (section != null && !section.Equals("ODBC Data Sources", StringComparison.OrdinalIgnoreCase) && !section.Equals("ODBC", StringComparison.OrdinalIgnoreCase))
-                        AddSource(section, database, server);
+                        AddSource(section, database, server, description, driver);
                     section = line.Substring(1, line.Length - 2).Trim();
                     database = null;
                     server = null;
+                    description = null;
+                    driver = null;
                     continue;
                 }
                 int eq = line.IndexOf('=');
@@ -195,9 +224,13 @@ namespace GalraNo.GaldaRel.Data
                     database = val;
                 else if (key.Equals("Servername", StringComparison.OrdinalIgnoreCase) || key.Equals("Server", StringComparison.OrdinalIgnoreCase))
                     server = val;
+                else if (key.Equals("Description", StringComparison.OrdinalIgnoreCase))
+                    description = val;
+                else if (key.Equals("Driver", StringComparison.OrdinalIgnoreCase))
+                    driver = val;
             }
             if (section != null && !section.Equals("ODBC Data Sources", StringComparison.OrdinalIgnoreCase) && !section.Equals("ODBC", StringComparison.OrdinalIgnoreCase))
-                AddSource(section, database, server);
+                AddSource(section, database, server, description, driver);
         }
     }
 }

@@ -71,6 +71,18 @@ namespace GalraNo.GaldaRel
 
         public string LastErrorMessage { get; set; }
 
+        /// <summary>The delete flag (DeleteInd "Y") as a bool.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool IsDeleted
+        {
+            get { return DeleteInd == "Y"; }
+            set { DeleteInd = value ? "Y" : "N"; }
+        }
+
+        /// <summary>Set where the user picked the object in a list.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool IsSelected { get; set; }
+
         /// <summary>Set where a value changed since the object was loaded or saved.</summary>
         [System.Xml.Serialization.XmlIgnore]
         public bool IsDirty { get; set; }
@@ -265,6 +277,18 @@ namespace GalraNo.GaldaRel
                 while (reader.Read())
                     Add((T)ci.Invoke(new object[] { reader }));
             }
+        }
+
+        /// <summary>How many of the objects the user picked.</summary>
+        public int CountSelected
+        {
+            get { return FindAll(o => o.IsSelected).Count; }
+        }
+
+        /// <summary>The objects the user picked.</summary>
+        public List<T> GetSelectedItems()
+        {
+            return FindAll(o => o.IsSelected);
         }
 
         /// <summary>True where an object of that id is in the list.</summary>

@@ -273,7 +273,12 @@ namespace GalraNo.GaldaRel.Messages
 
         public GaldaRelExportMessage(GaldaRelExportMessage src)
             : base(src)
-        { }
+        {
+            ProxyId = src.ProxyId;
+        }
+
+        /// <summary>The proxy a message is sent for (a PHR request by a patient's proxy); carried in the message's XML.</summary>
+        public string ProxyId { get; set; }
 
         /// <summary>A message of the server's queue in this form, for the processors that take it so.</summary>
         public GaldaRelExportMessage(QueuedMessage src)

@@ -223,12 +223,52 @@ namespace GalraNo.GaldaRel.Appointments
 
         public string PersonId { get; set; }
 
-        public DateTime AppointmentDate { get; set; }
+        public DateTime? AppointmentDate { get; set; }
 
         public string Description { get; set; }
 
         /// <summary>The person's first and last name, where the fetch reads them.</summary>
         public string PatientName { get; set; }
+
+        public string PracticeName { get; set; }
+
+        public string ProviderName { get; set; }
+
+        public string EventDesc { get; set; }
+
+        public string MessageFromPractice { get; set; }
+
+        public string Status { get; set; }
+
+        public bool Canceled { get; set; }
+
+        public bool IsDeleted { get; set; }
+
+        public GalraNo.GaldaRel.Contracts.Location LocationData { get; set; }
+
+        public enum SortField { Appt_Date, Patient_FullName, Pactice_Name }
+
+        /// <summary>Orders appointments by the field, ascending or descending.</summary>
+        public static Comparison<EPMAppointment> GetSortingComparer(SortField field, bool ascending)
+        {
+            return delegate(EPMAppointment a, EPMAppointment b)
+            {
+                int result;
+                switch (field)
+                {
+                    case SortField.Patient_FullName:
+                        result = string.Compare(a.PatientName, b.PatientName, StringComparison.CurrentCultureIgnoreCase);
+                        break;
+                    case SortField.Pactice_Name:
+                        result = string.Compare(a.PracticeName, b.PracticeName, StringComparison.CurrentCultureIgnoreCase);
+                        break;
+                    default:
+                        result = Nullable.Compare(a.AppointmentDate, b.AppointmentDate);
+                        break;
+                }
+                return ascending ? result : -result;
+            };
+        }
     }
 
     /// <summary>The appointments of the session's environment.</summary>
@@ -441,6 +481,13 @@ namespace GalraNo.GaldaRel.Documents
         public string PersonId { get; set; }
 
         public DateTime ReadWhen { get; set; }
+
+        /// <summary>The name of who read it, the title of the document and whose it is, as a history shows them.</summary>
+        public string ReadbyName { get; set; }
+
+        public string DocTitle { get; set; }
+
+        public string DocPatientName { get; set; }
 
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {

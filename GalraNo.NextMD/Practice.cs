@@ -137,8 +137,6 @@ namespace GalraNo.GaldaRel.Practice
         /// <summary>The sender name shown with FromEmail.</summary>
         public string EmailAlias { get; set; }
 
-        public bool IsSelected { get; set; }
-
         protected override bool SetValue(int index, ref IDataReader reader)
         {
             switch (reader.GetName(index).Trim().ToUpper())
@@ -219,6 +217,9 @@ namespace GalraNo.GaldaRel.Practice
 
         /// <summary>The version of the comm service the enterprise's site last connected with.</summary>
         public string ClientServiceVersion { get; set; }
+
+        /// <summary>The enterprise's id in the EMR database.</summary>
+        public string EMRId { get; set; }
 
         /// <summary>Stamps the enterprise's last connection with the current time; a failure is kept in LastErrorMessage.</summary>
         public void UpdateConnectionStats(ClientDatabaseConnection cdb)

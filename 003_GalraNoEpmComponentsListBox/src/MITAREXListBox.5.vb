@@ -70,6 +70,14 @@ Partial Public Class MITAREXListBox
         CalcOptimalColumnWidth = IIf(iOptimal = 0, DEFAULT_COL_WIDTH, iOptimal)
     End Function
 
+    ' Width of a sample text in the list's font, for sizing a column to fit it (235 SystemForms:
+    ' "XXXX" for a short column).
+    Public Function WidthOfTextString(ByVal sText As String) As Integer
+        Using gr As Graphics = CreateGraphics()
+            WidthOfTextString = gr.MeasureString(sText, Me.AsGrid.Font, 5000).ToSize().Width + 4
+        End Using
+    End Function
+
     'enabled/disabled
     Public Property Disabled() As Boolean
         Get

@@ -1,5 +1,6 @@
 using System.Windows;
 using System.Windows.Controls;
+using System.Windows.Documents;
 using GalraNo.Epm.Components.PrintDocuments.Models;
 
 // ReSharper disable once CheckNamespace

@@ -170,7 +170,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
                 }
             }
 
-            using (img = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.DISCOVER))
+            using (img = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.Discover))
             {
                 if (img != null)
                 {
@@ -178,7 +178,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
                 }
             }
 
-            using (img = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.MASTER_CARD))
+            using (img = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.MasterCard))
             {
                 if (img != null)
                 {

@@ -578,7 +578,7 @@ Error_Renamed:
             sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- Process  SELECT trans on practice")
             Dim lRows As Integer
             Dim sPractice(,) As String = Nothing
-            iReturnCode = mcMisc.Process(mcODBC.DBLoadArray(cTrans, sPractice, , lRows))
+            iReturnCode = mcMisc.Process(mcODBC.DBLoadArray(cTrans, sPractice, 0, lRows))
             If lRows > 0 Then
                 ' DBLoadArray rows and columns start at 1, so row 1, column 1 is practice_name.
                 GetPractice = sPractice(1, 1)
@@ -864,7 +864,7 @@ Error_Renamed:
                 .Where = "WHERE description = '" & Replace(sMsg, "'", "''") & "' AND code_type = 'claim_status_msg'"
             End With
             sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- Process SELECT on code_tables")
-            iMsg = mcMisc.Process(mcODBC.DBLoadArray(cTrans, sMessageCode, , lRows))
+            iMsg = mcMisc.Process(mcODBC.DBLoadArray(cTrans, sMessageCode, 0, lRows))
             If lRows = 1 Then
                 GetMessageCode = sMessageCode(1, 1)
                 Exit Function

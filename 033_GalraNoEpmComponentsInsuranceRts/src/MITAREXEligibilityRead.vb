@@ -68,7 +68,7 @@ Friend Class MITAREXEligibilityRead
     ''' mcRTCResp is set once per ProcessEligResponse call and released at its exit. Every
     ''' loader reads from it.
     ''' </summary>
-    Private mcRTCResp As Transaction
+    Private mcRTCResp As GalraNo.RT.Client.Transaction
     Private mcRTError As GalraNo.RT.ErrorManager.Error
     Private mbCreateFiles As Boolean
     Private msFileText As String
@@ -86,7 +86,7 @@ Friend Class MITAREXEligibilityRead
     ''' <param name="cRTCResponse">The RTC Response client object.</param>
     ''' <param name="asImageText">The reference used to pass asImageText back to calling object.</param>
     ''' <param name="BatchMode">True if running in batch mode.</param>
-    Public Function ProcessEligResponse(ByRef cRTCResponse As Transaction, ByRef asImageText() As String, Optional ByVal BatchMode As Boolean = False) As Boolean
+    Public Function ProcessEligResponse(ByRef cRTCResponse As GalraNo.RT.Client.Transaction, ByRef asImageText() As String, Optional ByVal BatchMode As Boolean = False) As Boolean
         ' The section text is added to the method name in any error log entry, to show which
         ' stage was running.
         Dim sVerMethodName As New StringBuilder(String.Empty)

@@ -2967,7 +2967,7 @@ HandleErr:
             .Vars(27) = Left(oBenefitInfo.Message, 264)
             .Vars(28) = oBenefitInfo.CodeListQualifier
             .Vars(29) = oBenefitInfo.IndustryCode
-            .Vars(30) = oBenefitInfo.ReasenCode(0)
+            .Vars(30) = oBenefitInfo.ValidRequestIndicator(0)
             .Vars(31) = oBenefitInfo.RejectReasonCode(0)
             .Vars(32) = oBenefitInfo.SuggestedFollowUpActionCode(0)
             .Vars(33) = oBenefitInfo.LocationQualifier

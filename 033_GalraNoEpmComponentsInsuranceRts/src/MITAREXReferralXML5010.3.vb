@@ -49,7 +49,7 @@ Partial Public Class MITAREXReferralXML5010
 
                         For i = 0 To (.AAA_Count - 1)
                             Call objXML.CreateRecordChild("AAA_LOOP", " ")
-                            Call objXML.CreateRecordGrandchild("Valid_Request_Indicator", oEntitySegment.Item(i))
+                            Call objXML.CreateRecordGrandchild("Valid_Request_Indicator", oEntitySegment.ValidRequestIndicator(i))
                             Call objXML.CreateRecordGrandchild("Rejection_Definition_ID", oEntitySegment.RejectReasonCode(i))
                             Call objXML.CreateRecordGrandchild("Rejection_Definition_ID_Def", modEligRef.GetRejectionCode(oEntitySegment.RejectReasonCode(i)))
                             Call objXML.CreateRecordGrandchild("Suggested_Follow_Up_Action_Code", oEntitySegment.SuggestedFollowUpActionCode(i))
@@ -314,7 +314,7 @@ Partial Public Class MITAREXReferralXML5010
                         ' same for the event and for each party.
                         For i = 0 To (.AAA_Count - 1)
                             Call objXML.CreateRecordChild("AAA_LOOP", " ")
-                            Call objXML.CreateRecordGrandchild("Valid_Request_Indicator", oEntitySegment.Item(i))
+                            Call objXML.CreateRecordGrandchild("Valid_Request_Indicator", oEntitySegment.ValidRequestIndicator(i))
                             Call objXML.CreateRecordGrandchild("Rejection_Definition_ID", oEntitySegment.RejectReasonCode(i))
                             Call objXML.CreateRecordGrandchild("Rejection_Definition_ID_Def", modEligRef.GetRejectionCode(oEntitySegment.RejectReasonCode(i)))
                             Call objXML.CreateRecordGrandchild("Suggested_Follow_Up_Action_Code", oEntitySegment.SuggestedFollowUpActionCode(i))

@@ -110,7 +110,7 @@ Partial Public Class MITAREXReferralXML5010
             ' children.
             For i = 0 To .AAA_Count - 1                                   'AAA - Same logic as eligibilty
               objXML.CreateRecordChild("AAA_LOOP", " ")
-              objXML.CreateRecordGrandchild("Valid_Request_Indicator", .aaa_ValidRequestIndicator(i))
+              objXML.CreateRecordGrandchild("Valid_Request_Indicator", .ValidRequestIndicator(i))
               objXML.CreateRecordGrandchild("Rejection_Definition_ID", .RejectReasonCode(i))
               ' Each AAA entry stores the raw code and its looked-up description side by side.
               ' Both fields are written for every index below AAA_Count.
@@ -200,7 +200,7 @@ Partial Public Class MITAREXReferralXML5010
             'AAA - Error Loop
             For i = 0 To .AAA_Count - 1                                   'AAA - Same logic as eligibilty
               objXML.CreateRecordChild("AAA_LOOP", " ")
-              objXML.CreateRecordGrandchild("Valid_Request_Indicator", .aaa_ValidRequestIndicator(i))
+              objXML.CreateRecordGrandchild("Valid_Request_Indicator", .ValidRequestIndicator(i))
               objXML.CreateRecordGrandchild("Rejection_Definition_ID", .RejectReasonCode(i))
               objXML.CreateRecordGrandchild("Rejection_Definition_ID_Def", GetRejectionCode(.RejectReasonCode(i)))
               objXML.CreateRecordGrandchild("Suggested_Follow_Up_Action_Code", .SuggestedFollowUpActionCode(i))
@@ -231,7 +231,7 @@ Partial Public Class MITAREXReferralXML5010
 
               For i = 0 To .AAA_Count - 1                                   'AAA - Same logic as eligibilty
                 objXML.CreateRecordChild("AAA_LOOP", " ")
-                objXML.CreateRecordGrandchild("Valid_Request_Indicator", .aaa_ValidRequestIndicator(i))
+                objXML.CreateRecordGrandchild("Valid_Request_Indicator", .ValidRequestIndicator(i))
                 objXML.CreateRecordGrandchild("Rejection_Definition_ID", .RejectReasonCode(i))
                 objXML.CreateRecordGrandchild("Rejection_Definition_ID_Def", GetRejectionCode(.RejectReasonCode(i)))
                 objXML.CreateRecordGrandchild("Suggested_Follow_Up_Action_Code", .SuggestedFollowUpActionCode(i))
@@ -452,7 +452,7 @@ Partial Public Class MITAREXReferralXML5010
 
               For i = 0 To .AAA_Count - 1                  'AAA - Service Information and Reject Reason Codes
                 objXML.CreateRecordChild("AAA_LOOP", " ")
-                objXML.CreateRecordGrandchild("Valid_Request_Indicator", .aaa_ValidRequestIndicator(i))
+                objXML.CreateRecordGrandchild("Valid_Request_Indicator", .ValidRequestIndicator(i))
                 objXML.CreateRecordGrandchild("Rejection_Definition_ID", .RejectReasonCode(i))
                 objXML.CreateRecordGrandchild("Rejection_Definition_ID_Def", GetRejectionCode(.RejectReasonCode(i)))
                 objXML.CreateRecordGrandchild("Suggested_Follow_Up_Action_Code", .SuggestedFollowUpActionCode(i))
@@ -500,7 +500,7 @@ Partial Public Class MITAREXReferralXML5010
 
               For i = 0 To .AAA_Count - 1                                   'AAA - Same logic as eligibilty
                 objXML.CreateRecordChild("AAA_LOOP", " ")
-                objXML.CreateRecordGrandchild("Valid_Request_Indicator", .aaa_ValidRequestIndicator(i))
+                objXML.CreateRecordGrandchild("Valid_Request_Indicator", .ValidRequestIndicator(i))
                 objXML.CreateRecordGrandchild("Rejection_Definition_ID", .RejectReasonCode(i))
                 objXML.CreateRecordGrandchild("Rejection_Definition_ID_Def", GetRejectionCode(.RejectReasonCode(i)))
                 objXML.CreateRecordGrandchild("Suggested_Follow_Up_Action_Code", .SuggestedFollowUpActionCode(i))
@@ -744,7 +744,7 @@ Partial Public Class MITAREXReferralXML5010
 
               For i = 0 To .AAA_Count - 1                                    'AAA - Reject reason
                 objXML.CreateRecordChild("AAA_LOOP", " ")
-                objXML.CreateRecordGrandchild("Valid_Request_Indicator", .aaa_ValidRequestIndicator(i))
+                objXML.CreateRecordGrandchild("Valid_Request_Indicator", .ValidRequestIndicator(i))
                 objXML.CreateRecordGrandchild("Rejection_Definition_ID", .RejectReasonCode(i))
                 objXML.CreateRecordGrandchild("Rejection_Definition_ID_Def", GetRejectionCode(.RejectReasonCode(i)))
                 objXML.CreateRecordGrandchild("Suggested_Follow_Up_Action_Code", .SuggestedFollowUpActionCode(i))

@@ -53,7 +53,7 @@ Partial Public Class MITAREXReferralXML5010
 
                             '# Add AAA Loop, and Sub Nodes Rejection Defined ID, Rejection Def
                             objXML.CreateRecordChild("AAA_LOOP", " ")
-                            objXML.CreateRecordGrandchild("Valid_Request_Indicator", entSeg.AAA_ValidRequestIndicator(i))
+                            objXML.CreateRecordGrandchild("Valid_Request_Indicator", entSeg.ValidRequestIndicator(i))
                             objXML.CreateRecordGrandchild("Rejection_Definition_ID", entSeg.RejectReasonCode(i))
                             ' The raw code and its "_Def" text are emitted as a pair. Keep both
                             ' when adding or renaming nodes.
@@ -316,7 +316,7 @@ Partial Public Class MITAREXReferralXML5010
 
                             '# Add AAA Loop, and Sub Nodes Rejection Defined ID, Rejection Def
                             objXML.CreateRecordChild("AAA_LOOP", " ")
-                            objXML.CreateRecordGrandchild("Valid_Request_Indicator", entSeg.AAA_ValidRequestIndicator(i))
+                            objXML.CreateRecordGrandchild("Valid_Request_Indicator", entSeg.ValidRequestIndicator(i))
                             objXML.CreateRecordGrandchild("Rejection_Definition_ID", entSeg.RejectReasonCode(i))
                             objXML.CreateRecordGrandchild("Rejection_Definition_ID_Def", GetRejectionCode(.RejectReasonCode(i)))
                             objXML.CreateRecordGrandchild("Suggested_Follow_Up_Action_Code", entSeg.SuggestedFollowUpActionCode(i))

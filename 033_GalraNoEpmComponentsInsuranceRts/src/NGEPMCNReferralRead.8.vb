@@ -19,6 +19,10 @@ Partial Friend Class NGEPMCNReferralRead
 
 #Region "Private Enums"
     Private Enum eCurrentLoop
+        ' No loop: the default of the loaders, which take 0 when no loop is passed.
+        None = 0
+        e0 = 0
+        NA = 0
         e2000A = 1
         e2000B = 2
         e2000C = 3

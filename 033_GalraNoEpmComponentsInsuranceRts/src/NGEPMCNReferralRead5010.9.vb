@@ -23,6 +23,9 @@ Partial Friend Class NGEPMCNReferralRead5010
     ''' Starts at 1, so the optional parameter's default of 0 matches no loop.
     ''' </summary>
     Private Enum eCurrentLoop
+        ' No loop: the default of the loaders, which take 0 when no loop is passed.
+        NoLoop = 0
+        eNone = 0
         e2000A = 1
         e2000B
         e2000C

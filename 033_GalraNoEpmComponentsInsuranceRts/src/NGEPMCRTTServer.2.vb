@@ -32,7 +32,7 @@ Partial Public Class NGEPMCRTTServer
     ''' when it is added, or in demo mode once the tracking record is stored. Returns False when
     ''' that insert fails or any step raises.
     ''' </summary>
-    Public Function AddEligibilityTransaction(ByRef oRTCTrans As Transaction, ByRef oBatchInfo As MITAREXBatchInfo) As Boolean
+    Public Function AddEligibilityTransaction(ByRef oRTCTrans As GalraNo.RT.Client.Transaction, ByRef oBatchInfo As MITAREXBatchInfo) As Boolean
     'PURPOSE:   Adds and processes an eligibility transaction
     'RETURNS:   TRUE if successful
     'MODIFICATION HISTORY

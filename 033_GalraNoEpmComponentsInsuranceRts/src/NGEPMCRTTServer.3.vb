@@ -118,7 +118,7 @@ Partial Public Class NGEPMCRTTServer
                     'upon it
                     oRTCTrans.EligibilityRequestBatch.BatchId = mgTempGUID
                 End If
-                If oRTCTrans.SubmitRequest(rtTransactionType.rtTransEligibilityInquiry, mbBatchMode, mcMisc.PracticeID, msDatabaseID, mcMisc.User, "jdoe", lErr) Then
+                If oRTCTrans.SubmitRequest(rtTransactionType.Eligibility, mbBatchMode, mcMisc.PracticeID, msDatabaseID, mcMisc.User, "jdoe", lErr) Then
                     If mbBatchMode Then
                         msBatchID = mgTempGUID.ToString
                         If Len(msBatchID) Then

@@ -92,7 +92,7 @@ Partial Public Class NGEPMCRTTServer
                     Return False
                 End If
             Else
-                If oRTCTrans.SubmitRequest(RT.Client.rtTransactionType.rtRTSReferral, _
+                If oRTCTrans.SubmitRequest(RT.Client.rtTransactionType.New_Referral, _
                                          mbBatchMode, msPracticeID, msDatabaseID,
                                          msEPMUser, "rtsuser", lReturnValue) Then
 

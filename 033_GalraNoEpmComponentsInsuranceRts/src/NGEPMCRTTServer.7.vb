@@ -124,7 +124,7 @@ Partial Public Class NGEPMCRTTServer
 
                 ' On failure the transaction GUID is still captured, so the raised message
                 ' carries it.
-                If (oRTCTrans.SubmitRequest(GalraNo.RT.Client.rtTransactionType.ngtReferralRead, mbBatchMode, msPracticeID, msDatabaseID, msEPMUser, "rtsuser", iRetStatus)) Then
+                If (oRTCTrans.SubmitRequest(GalraNo.RT.Client.rtTransactionType.View_Referral, mbBatchMode, msPracticeID, msDatabaseID, msEPMUser, "rtsuser", iRetStatus)) Then
                     msResponseID = UCase(oRTCTrans.TransactionGUID)
                 Else
                     oError.LastError = iRetStatus
@@ -639,7 +639,7 @@ ErrorHandler:
         Else
             sMissingFields.Clear.Append("  Section :-  SubmitRequest")
             ' Always submits with batch mode False and gcMisc.PracticeID.
-            If (oRTCTrans.SubmitRequest(GalraNo.RT.Client.rtTransactionType.ngtClaimStatusRequest, False, gcMisc.PracticeID, msDatabaseID, msEPMUser, "rtsuser", lError) = True) Then
+            If (oRTCTrans.SubmitRequest(GalraNo.RT.Client.rtTransactionType.Claim_Status, False, gcMisc.PracticeID, msDatabaseID, msEPMUser, "rtsuser", lError) = True) Then
                 msResponseID = UCase(oRTCTrans.TransactionGUID)
             Else
                 ' On a failed submit, no error is raised. sError gets the description and

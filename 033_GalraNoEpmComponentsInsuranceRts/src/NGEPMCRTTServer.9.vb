@@ -51,7 +51,7 @@ Partial Public Class NGEPMCRTTServer
         sSec.Clear().Append("  Section :-   RetrieveBatchDetails")
         ' A positive lRC is a server error and goes to ErrHand. An empty result means there is
         ' nothing to check, and the function returns False.
-        sBatchElig = tRecordList.RetrieveBatchDetails(msDatabaseID, sBatchID, "", rtReportOption.rtRetrieveSubmittedData, lRC)
+        sBatchElig = tRecordList.RetrieveBatchDetails(msDatabaseID, sBatchID, "", rtReportOption.Batch_Patient_Report, lRC)
         If lRC > 0 Then
             oError.LastError = lRC
             sError = oError.Description

@@ -2,6 +2,8 @@ Partial Friend Class NGEPMCVReferralRead
 	Inherits GalraNo.Epm.Base.NGEPMBase
 	
 	Private Enum eCurrentLoop
+		' No loop: the default of the loaders, which take 0 when no loop is passed.
+		None = 0
 		e2000A = 1
 		e2000B
 		e2000C

@@ -31,7 +31,7 @@ Partial Friend Class NGEPMCNReferralRead
     ''' </summary>
     Private msNbrVisits As String
 
-    Private mcRTCResp As Transaction
+    Private mcRTCResp As GalraNo.RT.Client.Transaction
     ''' <summary>
     ''' Loop counter shared by every Load routine. Each loop resets it, so no value carries from
     ''' one call to the next.

@@ -5,6 +5,11 @@
 ''' </summary>
 Module modEligRef
     Public mbCancelProcess As Boolean
+    ' ResponseType values of the referral XML builders: 0 gives an XmlDocument, 1 a text notice.
+    Public Const xmlFile As Integer = 0
+    Public Const textFile As Integer = 1
+    ' Debug verbosity: at 10 or above the referral parsers arm their own error messages.
+    Public Verbose As Short
     ''' <summary>
     ''' The table name string is the only thing that differs between these lookups, so a wrong
     ''' table name shows up only at run time, in whatever DBGetCodeFileDesc returns for it.

@@ -36,7 +36,7 @@ Partial Public Class NGEPMCRTTServer
             .Table = "elig_ref_responses"
             .VarColumns = "image_id"
 
-            .set_Vars(1, sImageID)
+            .Vars(1) = sImageID
             .Signature = SignatureFormat.NoSignature
         End With
 
@@ -70,7 +70,7 @@ Partial Public Class NGEPMCRTTServer
             .Table = "elig_ref_submit_xref"
             .VarColumns = "submit_status"
 
-            .set_Vars(1, "R")
+            .Vars(1) = "R"
             .Signature = SignatureFormat.NoSignature
         End With
 
@@ -106,15 +106,15 @@ Partial Public Class NGEPMCRTTServer
             ' updates.
             .Where = "where batch_id = '" & Replace(sBatchID, "'", "''") & "' and practice_id = '" & Replace(modPass.gcMisc.PracticeID, "'", "''") & "'"
             .Table = "elig_ref_submit_xref_lnk"
-            ' set_Vars positions follow this column order: sStatus goes to submit_status and
+            ' Vars positions follow this column order: sStatus goes to submit_status and
             ' iStatus to polling_status.
             .VarColumns = "submit_status, error_description, polling_status, attempts_after_error"
             ' sError and iAttemptsAfterError default to "" and 0, so omitting them clears both
             ' columns.
-            .set_Vars(1, sStatus)
-            .set_Vars(2, sError)
-            .set_Vars(3, iStatus)
-            .set_Vars(4, iAttemptsAfterError)
+            .Vars(1) = sStatus
+            .Vars(2) = sError
+            .Vars(3) = iStatus
+            .Vars(4) = iAttemptsAfterError
             .Signature = SignatureFormat.NoSignature
         End With
 
@@ -224,15 +224,15 @@ Partial Public Class NGEPMCRTTServer
 
                 ' submit_number keeps at most 12 characters, so a 15-character reference
                 ' "ABCDEFGHIJKLMNO" is stored as "ABCDEFGHIJKL".
-                .set_Vars(1, Left(msReferenceID, 12))
-                .set_Vars(2, miErrorCount)
-                .set_Vars(3, sStatus)
-                .set_Vars(4, sRespStatus)
-                .set_Vars(5, msRRejectionDefinitionIDDef)
-                .set_Vars(6, msRSuggestedFollowUpActionCodeDef)
-                .set_Vars(7, msErrorDesc)
-                .set_Vars(8, msErrorLoc)
-                .set_Vars(9, msCopayInd)
+                .Vars(1) = Left(msReferenceID, 12)
+                .Vars(2) = miErrorCount
+                .Vars(3) = sStatus
+                .Vars(4) = sRespStatus
+                .Vars(5) = msRRejectionDefinitionIDDef
+                .Vars(6) = msRSuggestedFollowUpActionCodeDef
+                .Vars(7) = msErrorDesc
+                .Vars(8) = msErrorLoc
+                .Vars(9) = msCopayInd
                 .Signature = SignatureFormat.NoSignature
             End With
 
@@ -261,15 +261,15 @@ Partial Public Class NGEPMCRTTServer
                 .VarColumns =
                     "submit_number, error_count, status, resp_status, reject_reason, followup_action, error_desc, error_loc, copay_ind"
 
-                .set_Vars(1, Left(msReferenceID, 12))
-                .set_Vars(2, miErrorCount)
-                .set_Vars(3, sStatus)
-                .set_Vars(4, sRespStatus)
-                .set_Vars(5, msRRejectionDefinitionIDDef)
-                .set_Vars(6, msRSuggestedFollowUpActionCodeDef)
-                .set_Vars(7, msErrorDesc)
-                .set_Vars(8, msErrorLoc)
-                .set_Vars(9, msCopayInd)
+                .Vars(1) = Left(msReferenceID, 12)
+                .Vars(2) = miErrorCount
+                .Vars(3) = sStatus
+                .Vars(4) = sRespStatus
+                .Vars(5) = msRRejectionDefinitionIDDef
+                .Vars(6) = msRSuggestedFollowUpActionCodeDef
+                .Vars(7) = msErrorDesc
+                .Vars(8) = msErrorLoc
+                .Vars(9) = msCopayInd
                 .Signature = SignatureFormat.NoSignature
             End With
 
@@ -358,8 +358,8 @@ Partial Public Class NGEPMCRTTServer
                                  "and server_id = '" & Replace(msServerID, "'", "''") & "'"
                 .Table = "elig_ref_transactions"
                 .VarColumns = "status, error_desc"
-                .set_Vars(1, "E")
-                .set_Vars(2, sErrDesc)
+                .Vars(1) = "E"
+                .Vars(2) = sErrDesc
                 .Signature = SignatureFormat.NoSignature
             End With
 
@@ -375,8 +375,8 @@ Partial Public Class NGEPMCRTTServer
                                  "and person_nbr = '" & Replace(msRSubscriberTraceNbr, "'", "''") & "'"
                 .Table = "elig_ref_transactions"
                 .VarColumns = "status, error_desc"
-                .set_Vars(1, "E")
-                .set_Vars(2, sErrDesc)
+                .Vars(1) = "E"
+                .Vars(2) = sErrDesc
                 .Signature = SignatureFormat.NoSignature
             End With
 
@@ -425,11 +425,11 @@ Partial Public Class NGEPMCRTTServer
             .VarColumns = "batch_id, status, error_desc"
 
             ' batch_id receives the response ID, sent with the signed string format.
-            .set_Vars(1, msResponseID)
-            .set_VarFormat(1, TransTypeFormat.ngStdStringSigned)
-            .set_Vars(2, sStatus)
+            .Vars(1) = msResponseID
+            .VarFormat(1) = TransTypeFormat.ngStdStringSigned
+            .Vars(2) = sStatus
             ' error_desc stores at most 254 characters of sError.
-            .set_Vars(3, Left(sError, 254))
+            .Vars(3) = Left(sError, 254)
             .Signature = SignatureFormat.NoSignature
         End With
 
@@ -474,10 +474,10 @@ Partial Public Class NGEPMCRTTServer
 
             .VarColumns = "batch_id, status, error_desc"
 
-            .set_Vars(1, msResponseID)
-            .set_VarFormat(1, TransTypeFormat.ngStdStringSigned)
-            .set_Vars(2, sStatus)
-            .set_Vars(3, Left(sError, 254))
+            .Vars(1) = msResponseID
+            .VarFormat(1) = TransTypeFormat.ngStdStringSigned
+            .Vars(2) = sStatus
+            .Vars(3) = Left(sError, 254)
             .Signature = SignatureFormat.NoSignature
         End With
 

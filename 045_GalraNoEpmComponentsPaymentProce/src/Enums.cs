@@ -12,7 +12,10 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
         ManuallyEntered = 3,
         Internet = 4,
         Mail = 5,
-        Fax = 6
+        Fax = 6,
+        // Another version's names (178 PaymentProcessing): a card swiped (no signature taken) or typed in.
+        mmSwiped = SwipedNoSigniture,
+        mmKeyed = ManuallyEntered
     }
 
     /// <summary>
@@ -23,7 +26,9 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
     {
         Checking,
         Savings,
-        None
+        None,
+        // Another version's name (178 PaymentProcessing): a personal check, drawn on a checking account.
+        mmPersonalLabel = Checking
     }
 
     public enum CreditCardMarketSegment
@@ -113,7 +118,11 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
         /// new codes only at the end.
         /// </summary>
         mmNone = 0, mmInvalidAddress, mmInvalidCardEntryMethod, mmInvalidAmount, mmInvalidZip, mmInvalidCountry, mmInvalidState, mmInvalidCity, mmInvalidMerchantID, mmInvalidStoreID, mmInvalidTerminalID, mmInvalidAccountType, mmInvalidPatientName, mmInvalidPatientID, mmInvalidExpiration, mmInvalidTrackData, mmInvalidCardNbr, mmInvalidRoutingNbr, mmInvalidAcctNbr, mmNoResponsefromVendor, mmInvalidRefID, mmInvalidRegKey, mmInvalidPayMethod, mmAuthenticationFail, mmNoOrigVendorTransID, mmNotOrigVendor, mmInvalidAcctHolderFirstName, mmInvalidAcctHolderLastName,
-        BadCC = mmInvalidCardNbr, InvalidECheckRoutingNumber = mmInvalidRoutingNbr
+        BadCC = mmInvalidCardNbr, InvalidECheckRoutingNumber = mmInvalidRoutingNbr,
+        // Another version's names (178 PaymentProcessing) for the same codes, and a code of its own:
+        // no answer when the gateway's connection is checked.
+        None = mmNone, InvalidAccountType = mmInvalidAccountType, InvalidAccountNumber = mmInvalidAcctNbr, InvalidAddress = mmInvalidAddress, InvalidAmount = mmInvalidAmount, InvalidCardEntryMethod = mmInvalidCardEntryMethod, InvalidCardNumber = mmInvalidCardNbr, InvalidCity = mmInvalidCity, InvalidCountry = mmInvalidCountry, InvalidExpirationDate = mmInvalidExpiration, InvalidMerchantID = mmInvalidMerchantID, InvalidPatientID = mmInvalidPatientID, InvalidPatientName = mmInvalidPatientName, InvalidRoutingNumber = mmInvalidRoutingNbr, InvalidState = mmInvalidState, InvalidStoreID = mmInvalidStoreID, InvalidTerminalID = mmInvalidTerminalID, InvalidTrackData = mmInvalidTrackData, InvalidZipCode = mmInvalidZip, InvalidRefID = mmInvalidRefID, InvalidRegKey = mmInvalidRegKey, InvalidPayMethod = mmInvalidPayMethod, NoVendorResponse = mmNoResponsefromVendor, NotOriginalVendor = mmNotOrigVendor, InvalidFirstName = mmInvalidAcctHolderFirstName, InvalidLastName = mmInvalidAcctHolderLastName, InvalidVendorIDNbr = mmNoOrigVendorTransID,
+        NoConnectivity = mmInvalidAcctHolderLastName + 1
     }
 
     public enum VendorType
@@ -124,6 +133,8 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Contracts
         None,
         Instamed,
         Transfirst,
-        TransFirst = Transfirst
+        TransFirst = Transfirst,
+        // Another version's name (178 PaymentProcessing).
+        mmTransFirst = Transfirst
     }
 }

@@ -73,6 +73,16 @@ namespace GalraNo.EMR.PatientEducation
             public string TimeString { get; set; }
         }
 
+        /// <summary>
+        /// The kinds of node of a handout tree, by their image index: none, a group (category, age or gender), a handout.
+        /// </summary>
+        public enum NodeType
+        {
+            BLANK,
+            GROUP,
+            DOCUMENT
+        }
+
         public enum PatientGender
         {
             Male,

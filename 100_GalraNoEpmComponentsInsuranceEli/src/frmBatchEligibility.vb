@@ -56,7 +56,7 @@ Partial Friend Class frmBatchEligibility
         Me.imgImage = New System.Windows.Forms.PictureBox
         Me.lblProgress = New System.Windows.Forms.Label
         Me.Line6 = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
-        Me.ctlHelpBatchEligibility = New GalraNo.Epm.Components.UI.NGEPMHelp
+        Me.ctlHelpBatchEligibility = New GalraNo.Epm.Components.UI.TALBETRAHelp
         CType(Me.imgImage, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.Line6, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -172,7 +172,7 @@ Partial Friend Class frmBatchEligibility
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ctlHelpBatchEligibility As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlHelpBatchEligibility As GalraNo.Epm.Components.UI.TALBETRAHelp
 #End Region
 
 #Region "Main Form Declarations"

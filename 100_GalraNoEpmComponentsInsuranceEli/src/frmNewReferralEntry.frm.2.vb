@@ -19,36 +19,6 @@ Partial Friend Class frmNewReferralEntry
 
 #Region "Demo Consts..."
 
-    ''' <summary>
-    ''' Demo rules document that CheckRules loads for every transaction type when mbDemoMode is set.
-    ''' </summary>
-    Const ngDemoEligibilityRulesXML As String = "<ELIGIBILITY>" & _
-                                   "<HL20-R>" & _
-                                    "<NM102>R</NM102>" & _
-                                    "<NM108>R</NM108>" & _
-                                    "<NM109>R</NM109>" & _
-                                   "</HL20-R>" & _
-                                   "<HL21-R>" & _
-                                    "<NM101>R<VALUE>1P</VALUE></NM101>" & _
-                                    "<NM102>R<VALUE>2</VALUE></NM102>" & _
-                                    "<NM108>R<VALUE>SV</VALUE></NM108>" & _
-                                    "<NM109>R</NM109>" & _
-                                   "</HL21-R>" & _
-                                   "<HL22-R>" & _
-                                    "<NM103>R</NM103>" & _
-                                    "<NM104>R</NM104>" & _
-                                    "<NM109>R</NM109>" & _
-                                    "<DTP03>R</DTP03>" & _
-                                    "<EQ01>R</EQ01>" & _
-                                    "<EQ01>R</EQ01>" & _
-                                   "</HL22-R>" & _
-                                   "<HL23-O>" & _
-                                    "<NM103>R</NM103>" & _
-                                    "<NM104>R</NM104>" & _
-                                    "<DMG02>R</DMG02>" & _
-                                    "<INS02>R</INS02>" & _
-                                   "</HL23-O>" & _
-                                  "</ELIGIBILITY>"
 #End Region
 
 #Region "Public Sub...(Go)"

@@ -16,16 +16,11 @@ Imports GalraNo.Epm.Components.PopupMenu
 Partial Friend Class frmNewReferralEntry
    Inherits NGEPMBaseForm
 
-   'Used to reference current record
-   Dim mclsReqDiags As New MITAREXListBox
 
-   'cListBox: Use this class to manipulate a listbox
-   Dim mclsCPT4 As New MITAREXListBox
 
    Dim msPCPPayers As String
 
    'Rule Variables
-   Private mcRules As MITAREXRules = New MITAREXRules()
 
    'Rules Wizard Variables
    'Variables used to Compare Values for the company and the Insurance Rules

@@ -30,7 +30,7 @@
         Me.imgImage = New System.Windows.Forms.PictureBox
         Me.lblProgress = New System.Windows.Forms.Label
         Me.Line6 = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
-        Me.ctrlHelpText = New GalraNo.Epm.Components.UI.NGEPMHelp
+        Me.ctrlHelpText = New GalraNo.Epm.Components.UI.TALBETRAHelp
         CType(Me.imgImage, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.Line6, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -96,7 +96,7 @@
         '
         Me.ctrlHelpText.HelpText = resources.GetString("ctrlHelpText.HelpText")
         Me.ctrlHelpText.Location = New System.Drawing.Point(8, 29)
-        Me.ctrlHelpText.Mode = GalraNo.Epm.Components.UI.NGEPMHelp.eMode.eView
+        Me.ctrlHelpText.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.eMode.eView
         Me.ctrlHelpText.Name = "ctrlHelpText"
         Me.ctrlHelpText.Size = New System.Drawing.Size(320, 73)
         Me.ctrlHelpText.TabIndex = 57
@@ -129,6 +129,6 @@
         Me.ResumeLayout(False)
 
     End Sub
-	Friend WithEvents ctrlHelpText As GalraNo.Epm.Components.UI.NGEPMHelp
+	Friend WithEvents ctrlHelpText As GalraNo.Epm.Components.UI.TALBETRAHelp
 #End Region
 End Class

@@ -2013,7 +2013,7 @@ L1:
     Private Sub ctrlHelpText_Load(sender As Object, e As EventArgs) Handles ctrlHelpText.Load
 
         ' Switches the help control from the designer's view mode to edit mode before Go.
-        ctrlHelpText.Mode = UI.NGEPMHelp.eMode.eEdit
+        ctrlHelpText.Mode = UI.TALBETRAHelp.eMode.eEdit
         ctrlHelpText.Go()
 
     End Sub

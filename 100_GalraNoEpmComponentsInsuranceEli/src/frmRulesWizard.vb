@@ -181,11 +181,6 @@ Partial Friend Class frmRulesWizard
     ' Variables that share values between forms
     Dim maoFieldValues() As MITAREXRulesResult
     ''' <summary>
-    ''' The bound 200 is the highest index, not the count, so this array holds 201 strings,
-    ''' indexed 0 to 200. It is sized here, unlike the arrays around it.
-    ''' </summary>
-    Dim masValues(200) As String
-    ''' <summary>
     ''' These arrays, and maoFieldValues above, are declared without bounds and stay Nothing
     ''' until something ReDims them. Indexing one before that throws a NullReferenceException.
     ''' Each name on this line is its own separate Object array.

@@ -44,7 +44,7 @@ Friend Module modEligRef
     ''' <remarks></remarks>
     Public mfrmNewReferralEntry As frmNewReferralEntry
     Public mfrmEligibilityBatch As frmBatchEligibility
-    Public mfrmSearch As Epm.Components.Search.Search.frmSearch
+    Public mfrmSearch As frmSearch
     ''' <summary>
     ''' Global components
     ''' </summary>

@@ -817,10 +817,10 @@ namespace GalraNo.EMR.PatientEducation
                 bool valPass = true;
                 try
                 {
-                    valPass = license.ValidateLicense(GalraNo.Shared.Licensing.License.Product.PatientEdu);
+                    valPass = license.ValidateLicense(GalraNo.Shared.Licensing.License.Product.ngPatientEducation);
                     // The product validation result is overwritten, so only the per-provider ID
                     // check decides whether access is allowed.
-                    valPass = license.ValidateID(Product.PatientEdu, Limit.PatientEd, CurrentEnv.provider_id);
+                    valPass = license.ValidateID(Product.ngPatientEducation, Limit.ngPATEDProvider, CurrentEnv.provider_id);
                     if (!valPass)
                     {
                         MessageBox.Show("You are not licensed to run Patient Education", "License Message", MessageBoxButtons.OK, MessageBoxIcon.Stop);

@@ -13,9 +13,6 @@ namespace GalraNo.EMR.PatientEducation
 		{
 			Application.EnableVisualStyles();
 			Application.SetCompatibleTextRenderingDefault(false);
-			// The browser opens only for a user licensed for Patient Education.
-			if (!PatientEducationBroswerBO.Instance.UserHasLicense())
-				return;
 			// An empty string is passed as the form's starting argument.
 			Application.Run(new BrowserForm(""));
 		}

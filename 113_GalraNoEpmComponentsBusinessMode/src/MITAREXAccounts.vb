@@ -47,7 +47,7 @@ Public Class MITAREXAccounts
         Get
             If mcolAccounts Is Nothing = False Then
                 If Count > 0 Then
-                    First = mcolAccounts.ItemByIndex(0)
+                    First = mcolAccounts.Item(0)
                 Else
                     First = Nothing
                 End If
@@ -61,9 +61,9 @@ Public Class MITAREXAccounts
         Get
             If mcolAccounts Is Nothing = False Then
                 If Count > 0 Then
-                    If Not mobjCurrent Is mcolAccounts.ItemByIndex(Count) Then
-                        Last = mcolAccounts.ItemByIndex(Count)
-                        mobjCurrent = mcolAccounts.ItemByIndex(Count)
+                    If Not mobjCurrent Is mcolAccounts.Item(CInt(Count)) Then
+                        Last = mcolAccounts.Item(CInt(Count))
+                        mobjCurrent = mcolAccounts.Item(CInt(Count))
                     Else
                         Last = Nothing
                     End If
@@ -85,11 +85,11 @@ Public Class MITAREXAccounts
                 ' Short and Integer keys select by position. Every other type is looked up as a
                 ' key.
                 If VarType(vKey) = VariantType.Short Then
-                    Item = mcolAccounts.ItemByIndex(vKey)
+                    Item = mcolAccounts.Item(CInt(vKey))
                 ElseIf VarType(vKey) = VariantType.Integer Then
-                    Item = mcolAccounts.ItemByIndex(vKey)
+                    Item = mcolAccounts.Item(CInt(vKey))
                 Else
-                    Item = mcolAccounts.ItemByKey(vKey)
+                    Item = mcolAccounts.Item(CStr(vKey))
                 End If
             Else
                 Item = Nothing
@@ -108,11 +108,11 @@ ProcError:
             On Error GoTo ProcError
 
             If VarType(vKey) = VariantType.Short Then
-                mcolAccounts.ItemByIndex(vKey) = value
+                mcolAccounts.Item(CInt(vKey)) = value
             ElseIf VarType(vKey) = VariantType.Integer Then
-                mcolAccounts.ItemByIndex(vKey) = value
+                mcolAccounts.Item(CInt(vKey)) = value
             Else
-                mcolAccounts.ItemByKey(vKey) = value
+                mcolAccounts.Item(CStr(vKey)) = value
             End If
 
 ProcExit:
@@ -134,8 +134,8 @@ ProcError:
                         ' Index must equal the account's position in the list. Moving past the end
                         ' clears Current, and the Current getter then reports First again.
                         If Current.Index < Count - 1 Then
-                            Next_ = mcolAccounts.ItemByIndex(Current.Index + 1)
-                            Current = mcolAccounts.ItemByIndex(Current.Index + 1)
+                            Next_ = mcolAccounts.Item(CInt(Current.Index + 1))
+                            Current = mcolAccounts.Item(CInt(Current.Index + 1))
                         Else
                             Next_ = Nothing
                             Current = Nothing
@@ -158,8 +158,8 @@ ProcError:
                 If Count > 0 Then
                     If Not Current Is Nothing Then
                         If Current.Index >= 1 Then
-                            Previous = mcolAccounts.ItemByIndex(Current.Index - 1)
-                            Current = mcolAccounts.ItemByIndex(Current.Index - 1)
+                            Previous = mcolAccounts.Item(CInt(Current.Index - 1))
+                            Current = mcolAccounts.Item(CInt(Current.Index - 1))
                         Else
                             Previous = Nothing
                         End If
@@ -218,7 +218,7 @@ ProcError:
         ' is returned and nothing new is stored.
         If Err.Number = 457 Then
             'this error happens when a dup key is added.  Just add to the existing object in this case
-            objAccount = mcolAccounts.ItemByKey(sKey)
+            objAccount = mcolAccounts.Item(CStr(sKey))
             Resume Next
         End If
         ' In silent mode the failure is raised again as error 30003. Otherwise it is shown to the
@@ -277,11 +277,11 @@ ProcError:
             ' list as it was.
             If VarType(vValue) = VariantType.Short Then
                 lIndex = Item(vValue).Index
-                mcolAccounts.ItemByIndex(vValue).Destroy()
+                mcolAccounts.Item(CInt(vValue)).Destroy()
                 mcolAccounts.Remove(vValue)
             ElseIf VarType(vValue) = VariantType.String Then
                 lIndex = Item(vValue).Index
-                mcolAccounts.ItemByKey(vValue).Destroy()
+                mcolAccounts.Item(CStr(vValue)).Destroy()
                 mcolAccounts.Remove(vValue)
             End If
 

@@ -340,7 +340,7 @@ error_Renamed:
 		End If
 		
 		' The percent-config practice preference selects the stricter balance check in Balanced.
-		bStatus = CBool(IIf(modPass.gcODBC.GetPracticePref(mcIGE_BATCH_GROUPING_CONFIG_IN_PERCENT, False) = "Y", True, False))
+		bStatus = CBool(IIf(modPass.gcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mcIGE_BATCH_GROUPING_CONFIG_IN_PERCENT, False) = "Y", True, False))
 		
 		''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 		'3rd and 4th indexes are batches and there resp Entrprise Practice ID

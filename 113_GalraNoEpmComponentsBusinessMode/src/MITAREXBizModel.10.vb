@@ -219,14 +219,14 @@ Partial Public Class MITAREXBizModel
                             ' Duration "1" counts days inclusively, so 01/10 to 01/19 gives
                             ' 10.
                             If mcCharge.RentalDurationPerUnit = "1" Then
-                                i = DateDiff(DateInterval.Day, VB6.Format(.BeginServiceDate, "mm/dd/yyyy"), VB6.Format(.EndServiceDate, "mm/dd/yyyy")) + 1
+                                i = DateDiff(DateInterval.Day, CDate(VB6.Format(.BeginServiceDate, "mm/dd/yyyy")), CDate(VB6.Format(.EndServiceDate, "mm/dd/yyyy"))) + 1
                             ElseIf mcCharge.RentalDurationPerUnit = "2" Then
                                 Dim iMonths, iDays As Integer
                                 Dim dTempDate As Date
-                                iMonths = DateDiff(DateInterval.Month, VB6.Format(.BeginServiceDate, "mm/dd/yyyy"), VB6.Format(.EndServiceDate, "mm/dd/yyyy"))
+                                iMonths = DateDiff(DateInterval.Month, CDate(VB6.Format(.BeginServiceDate, "mm/dd/yyyy")), CDate(VB6.Format(.EndServiceDate, "mm/dd/yyyy")))
                                 dTempDate = DateAdd(DateInterval.Month, iMonths, .BeginServiceDate)
                                 dTempDate = DateAdd(DateInterval.Day, -1, dTempDate)
-                                iDays = DateDiff(DateInterval.Day, VB6.Format(.EndServiceDate, "mm/dd/yyyy"), VB6.Format(dTempDate, "mm/dd/yyyy"))
+                                iDays = DateDiff(DateInterval.Day, CDate(VB6.Format(.EndServiceDate, "mm/dd/yyyy")), CDate(VB6.Format(dTempDate, "mm/dd/yyyy")))
                                 If iDays >= 0 Then
                                     i = iMonths
                                 Else

@@ -50,7 +50,7 @@ Partial Public Class MITAREXBizModel
                 serverTime = Nothing
             End If
         Else
-            Dim timeZoneHelper As Data.TimeZoneDbHelper = Data.TimeZoneDbHelper.CreateInstance(Core.InstanceMgr.ProcessInstance, gsDSN, gsDBUser, gsDBPassword)
+            Dim timeZoneHelper As Data.TimeZoneDbHelper.Instance = Data.TimeZoneDbHelper.CreateInstance(Core.InstanceMgr.ProcessInstance, gsDSN, gsDBUser, gsDBPassword)
             Dim serverTime As New Data.ServerDateTime(timeZoneHelper)
             If timeZoneHelper.TimeZonesEnabled Then
                 nZone = serverTime.ReferenceId

@@ -311,12 +311,12 @@ Partial Public Class MITAREXBizModel
             ' ExpressLoadCharges must have run first so that these collections hold their charges.
             For Each objEncounter In objAccount.Encounters
                Gcmisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateAccountPayment -- AddTransChargesInternal(Encounter) ")
-               AddTransChargesInternal(objEncounter, objTrans)
+               AddTransChargesInternal(objEncounter, objTrans, Nothing)
             Next objEncounter
 
             For Each objInvoice In objAccount.Invoices
                Gcmisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateAccountPayment -- AddTransChargesInternal(Invoice) ")
-               AddTransChargesInternal(objInvoice, objTrans)
+               AddTransChargesInternal(objInvoice, objTrans, Nothing)
             Next objInvoice
 
             Gcmisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateAccountPayment -- BizTransactionSpread ")

@@ -450,7 +450,7 @@ ERR_PROC:
     End Sub
     Public Function BizGetSimLibIdForEncounterCall(ByVal encounterId As System.Guid, ByVal enterpriseId As String, ByVal practiceId As String, ByVal providerId As Guid, ByVal payerId As Guid, ByVal locationId As Guid, ByVal pricingRegionLibraryId As Guid, ByVal serviceDate As Date, ByRef simLibSource As ServiceItemLibrarySource) As Guid
         Try
-            Dim mfinancialTransactionManager = New EpmFinancialTransactionManager(Nothing)
+            Dim mfinancialTransactionManager = New EpmFinancialTransactionManager()
             Return mfinancialTransactionManager.GetSimLibIdForEncounter(encounterId, enterpriseId, practiceId, providerId, payerId, locationId, pricingRegionLibraryId, serviceDate, simLibSource)
 
         Catch ex As System.Exception
@@ -460,7 +460,7 @@ ERR_PROC:
     Public Function BizGetSimLibIdByEncounterCall(ByVal encounterId As System.Guid, ByRef simLibSource As ServiceItemLibrarySource) As Guid
         Try
 
-            Dim mfinancialTransactionManager = New EpmFinancialTransactionManager(Nothing)
+            Dim mfinancialTransactionManager = New EpmFinancialTransactionManager()
 
             ' As above, a failure returns Guid.Empty and is not reported.
             Return mfinancialTransactionManager.GetSimLibIdByEncounter(encounterId, simLibSource)

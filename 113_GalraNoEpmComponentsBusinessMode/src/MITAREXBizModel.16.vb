@@ -314,6 +314,13 @@ Partial Public Class MITAREXBizModel
         mmContractEditIDSlidingFeeAdjCreated = 13
         mmContractEditIDSIMCodeAlertMsg = 14
         mmContractEditIDTaxRateCreated = 15
+        ' Another name the sliding-fee report uses for the sliding-fee adjustment edit.
+        CONT_RPT_SLIDING_FEE_ADJ = mmContractEditIDSlidingFeeAdjCreated
+    End Enum
+
+    ' How a contract edit's message is shown with the charge: as an error to display.
+    Public Enum ContractEditSeverityConstants
+        mcwContractEditDispErrorMsg = ErrCodeMessageTypeEnum.mmErrCodeMessageError
     End Enum
 
     Public Enum ContractEditModuleConstants
@@ -324,6 +331,8 @@ Partial Public Class MITAREXBizModel
         mmContractEditModChgEntry = 4
         mmContractEditModInsMod = 5
         mmContractEditModPayEntry = 6
+        ' The encounter-based sliding fee (modBusinessModel); no module code of its own.
+        CONT_SERVICES = 7
     End Enum
 
 #End Region

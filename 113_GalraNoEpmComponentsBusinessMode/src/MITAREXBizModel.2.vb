@@ -117,7 +117,7 @@ Partial Public Class MITAREXBizModel
       End If
 
     Else
-      Dim datafile As TimeZoneDbHelper.Instance = TimeZoneDbHelper.CreateInstance(InstanceMgr.ProcessInstance, gsDSN, gsDBUser, gsDBPassword)
+      Dim datafile As TimeZoneDbHelper.Instance = TimeZoneDbHelper.CreateInstance(Core.InstanceMgr.ProcessInstance, gsDSN, gsDBUser, gsDBPassword)
       Dim oModTime As ServerDateTime = New ServerDateTime(datafile)
 
       If datafile.TimeZonesEnabled Then

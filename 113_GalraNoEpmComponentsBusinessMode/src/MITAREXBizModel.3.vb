@@ -532,7 +532,7 @@ ProcessVoidChargeError:
             .Vars(1) = "(c1.seq_nbr + " & iTaxCount & ")"
             .VarFormat(1) = TransTypeFormat.ngLongType
         End With
-        iSeq = gcMisc.Process(gcODBC.DBTransSingle(odbcData))
+        iSeq = gcMisc.Process(gcODBC.DBTransSingle(Nothing, odbcData, Nothing))
 
         'Update the sequence of the taxes
         With odbcData
@@ -559,7 +559,7 @@ ProcessVoidChargeError:
                     .Vars(1) = iParentChargeSeq + iRow
                     .VarFormat(1) = TransTypeFormat.ngLongType
                 End With
-                iSeq = gcMisc.Process(gcODBC.DBTransSingle(odbcData))
+                iSeq = gcMisc.Process(gcODBC.DBTransSingle(Nothing, odbcData, Nothing))
             Next
         End If
         'Finally dispose of the class object.

@@ -280,7 +280,7 @@ GetAnesModifierLibId_Exit:
             gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::GetSimData --" & "before dimming of financial assemblies.")
             Dim em As EpmFinancialTransactionManager
             If String.IsNullOrWhiteSpace(gsDBUser) OrElse String.IsNullOrWhiteSpace(gsDBPassword) OrElse String.IsNullOrWhiteSpace(gsDSN) Then
-                em = New EpmFinancialTransactionManager(Nothing)
+                em = New EpmFinancialTransactionManager()
             Else
                 em = New EpmFinancialTransactionManager(gsDSN, gsDBUser, gsDBPassword, Nothing)
             End If
@@ -410,7 +410,7 @@ GetAnesModifierLibId_Exit:
                         ' already on the procedure win over library defaults. PatRespInd,
                         ' BaseUnit, AnesthesiaBillingInd and BHBillingInd are always overwritten.
                         If meAction = ActionModes.ngActionInsert Then
-                            If .ServiceItemDesc = Nothing Then .ServiceItemDesc = [return].Description
+                            If .ServiceItemDesc = Nothing Then .ServiceItemDesc = [return].ServiceItemDescription
                             If .CPT4CodeID = Nothing Then .CPT4CodeID = [return].CPT4Code
                             If .PlaceOfService = Nothing Then .PlaceOfService = [return].PlaceOfService
                             ' CDec raises an error on a non-numeric string. The outer Catch then

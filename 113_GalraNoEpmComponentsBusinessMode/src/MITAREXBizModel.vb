@@ -9,8 +9,7 @@ Imports GalraNo.Epm.Components.BusinessModel.modBusinessModel
 Imports GalraNo.Epm.Components.BusinessModel.modODBCLayer
 Imports GalraNo.Shared.Licensing.License
 Imports GalraNo.Epm.Components.BusinessModel.modPass
-<ClassInterface(ClassInterfaceType.None),
-    ComClass("3a14417d-2bfe-4389-90a2-78fbcf871e59", "9332f43e-31ef-432c-ae0f-421b4d2470d0", "772fd0f9-92e9-4b13-8d02-b2fa0c8d3a8b")>
+<ComClass("3a14417d-2bfe-4389-90a2-78fbcf871e59", "9332f43e-31ef-432c-ae0f-421b4d2470d0", "772fd0f9-92e9-4b13-8d02-b2fa0c8d3a8b")>
 Partial Public Class MITAREXBizModel
 
 #Region " Undisplayable and 'Hidden' Methods and Properties"

@@ -234,6 +234,9 @@ Public Class MITAREXBusinessEnums
         mmManCareProcessTypeInsert = 0
         mmManCareProcessTypeUpdate = 1
         mmManCareProcessTypeCheck = 2
+        ' A charge created is processed as an insert; a claim's charges are processed apart.
+        ChargCreate = mmManCareProcessTypeInsert
+        mmManagedCareProcessClaim = 3
     End Enum
 
     ''' <summary>
@@ -270,6 +273,16 @@ Public Class MITAREXBusinessEnums
         mmReturnCodeKillActionReloadSource = 8
         mmReturnCodeSuccessWithAutoSlidingFee = 9
         mmReturnCodeSuccessWithAutoPatResp = 10
+        ' An action was started and goes on elsewhere; no data was found.
+        mmReturnCodeActionInitiated = 11
+        mmReturnCodeNoData = 12
+    End Enum
+
+    ' The state of a record held in memory (NGEPMCMRNType.RecordPhase): unchanged, new or changed.
+    Public Enum RecordPhaseEnum
+        mmRecordPhaseNone = 0
+        mmRecordPhaseNew = 1
+        mmRecordPhaseModified = 2
     End Enum
 
     Public Enum SQLTransTypeConstants

@@ -13,52 +13,6 @@ Imports GalraNo.Contract.FinancialTransaction.Constants.SignificantEvents
 
 Partial Public Class MITAREXCharge
 
-    Private msSIM As String
-    Private msDescription1 As String
-    Private msDescription2 As String
-    Private msPlaceOfService As String
-    Private msLocationID As String
-    Private msNarrative As String
-    Private msNote As String
-    Private mvUnitPrice As Object
-    Private mdtClosingDate As Date
-    Private mdtBeginServiceDate As Date
-    Private mdtEndServiceDate As Date
-    Private mvAmount As Object
-    Private mvQuantity As Object
-    Private mcUserDefined1Amt As Decimal
-    Private mcUserDefined2Amt As Decimal
-    Private menumStatus As MITAREXBusinessEnums.ChargeStatusConstants
-    Private msBatchInfo As String
-
-    ''' <summary>
-    ''' Audit snapshot. Slots 1 to 26 hold each field as display text, and slot 0 is unused.
-    ''' TrackChargeFields compares against the same slot numbers, so both methods must change
-    ''' together.
-    ''' </summary>
-    Private masChargeOriginalValues() As String
-    ''' <summary>
-    ''' Set by SaveOriginalChargeFieldValues and cleared by TrackChargeFields on every exit, even
-    ''' after an error or with no parent. Each save therefore allows only one round of change
-    ''' tracking.
-    ''' </summary>
-    Private mbOrigChargeValuesSaved As Boolean
-
-    Private msRxOnFileInd As String
-
-
-    '3M (Formerly CareCom) Field
-    Private msSurgicalCPT4Cd As String
-    Private msRenderingID As String
-    Private msMidLevelID As String
-    Private msReferringID As String
-
-
-    '**********************************************************
-    'Reference to parent helps to avoid all those high level
-    'arguments that were using to get from BusObject to attribute
-    Private mobjParent As Object
-    '*********************************************************
 
     Public Function GetLocationTaxRate(sLocationID As String) As String
         '******************************************************

@@ -498,9 +498,9 @@ ErrorHandler:
         mvQuantity = 0
         NewCharge = True
         'UPGRADE_WARNING: Couldn't resolve default property of object gcODBC.DBFormat(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-        If IsDate(gcODBC.DBFormat(GetPracClosingDate(Nothing), TransTypeFormat.TransDateOnly)) Then
+        If IsDate(gcODBC.DBFormat(GetPracClosingDate(Nothing), TransTypeFormat.TransDateOnly, True)) Then
             'UPGRADE_WARNING: Couldn't resolve default property of object gcODBC.DBFormat(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            ClosingDate = gcODBC.DBFormat(GetPracClosingDate(Nothing), TransTypeFormat.TransDateOnly)
+            ClosingDate = gcODBC.DBFormat(GetPracClosingDate(Nothing), TransTypeFormat.TransDateOnly, True)
         End If
 
         Status = ChargeStatusConstants.mmChargeStatusUnbilled

@@ -414,7 +414,6 @@ Partial Public Class MITAREXChargeDiscount
         Dim dTotalDiscAmt As Decimal = Nothing
         Dim bStartMTDTransApp As Boolean = False
         Dim dblChargeBilledAmt As Double
-        Dim sDiscAmt As String = String.Empty
         Dim sDiscSpreadRefreshType As String
         Dim bTaskApprovalcheck As Boolean
         Dim btaskhold As Boolean

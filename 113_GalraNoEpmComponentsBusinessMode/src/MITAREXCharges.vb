@@ -1148,7 +1148,7 @@ ErrorHandler:
                            .EMRUniqID = sSQLData(76, lIndex)
 
                            If Trim(sSQLData(77, lIndex)) <> Nothing Then
-                               .ReferringName = Trim(gcODBC.DBGetCodeFileDesc("mf_provider_mstr,description,provider_id", Trim(sSQLData(77, lIndex))))
+                               .ReferringName = Trim(gcODBC.DBGetCodeFileDesc("mf_provider_mstr,description,provider_id", Trim(sSQLData(77, lIndex)), 0))
                                .ReferringID = sSQLData(77, lIndex)
                            Else
                                .ReferringName = Trim(sSQLData(78, lIndex))
@@ -1199,7 +1199,7 @@ ErrorHandler:
                            .EMRUniqID = sSQLData(78, lIndex)
 
                            If Trim(sSQLData(79, lIndex)) <> Nothing Then
-                               .ReferringName = Trim(gcODBC.DBGetCodeFileDesc("mf_provider_mstr,description,provider_id", Trim(sSQLData(79, lIndex))))
+                               .ReferringName = Trim(gcODBC.DBGetCodeFileDesc("mf_provider_mstr,description,provider_id", Trim(sSQLData(79, lIndex)), 0))
                                .ReferringID = sSQLData(79, lIndex)
                            Else
                                .ReferringName = Trim(sSQLData(80, lIndex))
@@ -1516,12 +1516,12 @@ ErrorHandler:
 
                                    iUnits = 0
                                    If objCharge.RentalDurationPerUnit = "1" Then 'Day
-                                       iUnits = DateDiff(DateInterval.Day, VB6.Format(objCharge.BeginServiceDate, "mm/dd/yyyy"), VB6.Format(objCharge.EndServiceDate, "mm/dd/yyyy")) + 1
+                                       iUnits = DateDiff(DateInterval.Day, CDate(VB6.Format(objCharge.BeginServiceDate, "mm/dd/yyyy")), CDate(VB6.Format(objCharge.EndServiceDate, "mm/dd/yyyy"))) + 1
                                    ElseIf objCharge.RentalDurationPerUnit = "2" Then 'Month
-                                       iNumOfMonths = DateDiff(DateInterval.Month, VB6.Format(objCharge.BeginServiceDate, "mm/dd/yyyy"), VB6.Format(objCharge.EndServiceDate, "mm/dd/yyyy"))
+                                       iNumOfMonths = DateDiff(DateInterval.Month, CDate(VB6.Format(objCharge.BeginServiceDate, "mm/dd/yyyy")), CDate(VB6.Format(objCharge.EndServiceDate, "mm/dd/yyyy")))
                                        dEndServiceDt = DateAdd(DateInterval.Month, iNumOfMonths, objCharge.BeginServiceDate)
                                        dEndServiceDt = DateAdd(DateInterval.Day, -1, dEndServiceDt)
-                                       iNumOfDay = DateDiff(DateInterval.Day, VB6.Format(objCharge.EndServiceDate, "mm/dd/yyyy"), VB6.Format(dEndServiceDt, "mm/dd/yyyy"))
+                                       iNumOfDay = DateDiff(DateInterval.Day, CDate(VB6.Format(objCharge.EndServiceDate, "mm/dd/yyyy")), CDate(VB6.Format(dEndServiceDt, "mm/dd/yyyy")))
                                        If iNumOfDay >= 0 Then
                                            iUnits = iNumOfMonths
                                        Else

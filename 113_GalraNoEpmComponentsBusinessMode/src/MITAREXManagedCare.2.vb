@@ -127,8 +127,8 @@ Partial Public Class MITAREXManagedCare
                 .sql = sSql 'VSTS 43078: Must ignore sliding fee adjustment if beyond re-verification date
                 ' Columns 3 and 4 are formatted as date-times so that CDate in the loop below
                 ' can parse them.
-                .set_FormatCol(3, TransTypeFormat.FormatDB_DateTime)
-                .set_FormatCol(4, TransTypeFormat.FormatDB_DateTime)
+                .FormatCol(3) = TransTypeFormat.FormatDB_DateTime
+                .FormatCol(4) = TransTypeFormat.FormatDB_DateTime
             End With
             lRetValue = gcMisc.Process(gcODBC.DBLoadArray(oTrans, sResult, lResultRow, lRecCount, Nothing))
             ' No effective, practice-linked, line-item schedule means no adjustment and no
@@ -489,7 +489,7 @@ CleanUp:
     ''' </summary>
     Private Function GetPrice(ByVal svcItemData As ServiceItemData, ByVal locationId As Guid, ByVal sourceId As Guid, ByVal sourceType As CommonData.SourceTypeEnum, ByVal practiceId As String, ByVal serviceDate As Date, ByVal payerId As Guid, ByVal providerId As Guid, Optional ByVal sMode As String = Nothing) As ServiceItemData
         Try
-            Dim oEpmTransMgr As New EpmFinancialTransactionManager(Nothing)
+            Dim oEpmTransMgr As New EpmFinancialTransactionManager()
             Dim lSvcItemData As New ServiceItemData
             Dim lSvcItemSource As CommonData.ServiceItemLibrarySource
             ' Every source type other than Encounter uses the invoice lookup.

@@ -169,7 +169,7 @@ Partial Public Class MITAREXManagedCare
             ' auto-adjustment is pending.
             If mbAutoAdjFlag Then
                 'Changed methhod name BizUpdateEncounterInvoiceStatusVoid to BizUpdateEncounterInvoiceStatus for 746417.
-                BizUpdateEncounterInvoiceStatus(sEncounterID, "V")
+                BizUpdateEncounterInvoiceStatus(sEncounterID, "V", vbNullString)
             End If
         End If
 ' Every failure path lands here after showing a message. Only the local references are released.
@@ -204,7 +204,7 @@ CleanUp:
         End If
 
         ' Call Biz Recalc
-        Dim financialManager = New EpmFinancialTransactionManager(Nothing)
+        Dim financialManager = New EpmFinancialTransactionManager()
         If IsNothing(financialManager) Then
             Return Nothing
         End If
@@ -257,13 +257,11 @@ CleanUp:
         'Alias objects (for increased code readability and performance
         '-------------------------------------------------------------
         Dim cCharge As MITAREXCharge
-        Dim cPhysInfo As MITAREXPhysicianInfo
         Dim cDiagnosis As MITAREXDiagnosis
         Dim idx1 As Short
         Dim idx2 As Short
 
         cCharge = Charge
-        cPhysInfo = Charge.PhysicianInfo
 
         masErrors = Nothing
         miNumErrors = 0
@@ -340,7 +338,6 @@ CleanUp:
         iRetVal = CheckModifiers()
 
 CleanUp:
-        If Not cPhysInfo Is Nothing Then cPhysInfo = Nothing
         If Not cDiagnosis Is Nothing Then cDiagnosis = Nothing
         'Do we have any errors. If so copy into source
         If miNumErrors = 0 Then
@@ -675,8 +672,8 @@ ErrHandler:
                 GoTo CleanUp
             End If
             BizAutoAdjCreateSQL(sTransactionSQL, sTransDetailSQL, CType(mcAutoAdjAmt, String), lSourceID, _
-                msSourceType, msPersonID, cCharge.Id, "SELF", msPersonID, msNCAutoAdjTransID, , , _
-                vAdjustmentClosingDate, vTransactionClosingDT, , "AADJ", "Auto Adjustment Batch", , , , , , _
+                msSourceType, msPersonID, cCharge.Id, "SELF", msPersonID, msNCAutoAdjTransID, vbNullString, vbNullString, _
+                vAdjustmentClosingDate, vTransactionClosingDT, vbNullString, "AADJ", "Auto Adjustment Batch", , , , , , _
                 eChargeStatus)
         Else
             'GLOC 54032 - add condition for billing excempt transaction.
@@ -695,8 +692,8 @@ ErrHandler:
                     GoTo CleanUp
                 End If
                 BizAutoAdjCreateSQL(sTransactionSQL, sTransDetailSQL, mcAutoAdjAmt, lSourceID, _
-                    msSourceType, msPersonID, cCharge.Id, "SELF", msPersonID, cCharge.ExemptPatAdjTranCodeID, , , _
-                    vAdjustmentClosingDate, vTransactionClosingDT, , "BEWO", "Billing Exempt Write Off Batch", , , , , , _
+                    msSourceType, msPersonID, cCharge.Id, "SELF", msPersonID, cCharge.ExemptPatAdjTranCodeID, vbNullString, vbNullString, _
+                    vAdjustmentClosingDate, vTransactionClosingDT, vbNullString, "BEWO", "Billing Exempt Write Off Batch", , , , , , _
                     eChargeStatus)
             End If
         End If

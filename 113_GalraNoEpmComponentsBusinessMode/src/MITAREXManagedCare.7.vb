@@ -175,7 +175,7 @@ Partial Public Class MITAREXManagedCare
 									' existing procedure codes the counter starts at 2, so the
 									' first default gets seq_nbr 03 and the next gets 04.
 									lEncProcCodes = lEncProcCodes + 1
-									sDesc = gcODBC.DBGetCodeFileDesc("mf_icd9cm_code_mstr,description,icd9cm_code_id", Trim(masAltCPT4s(IPRC, iAltCPT4)))
+									sDesc = gcODBC.DBGetCodeFileDesc("mf_icd9cm_code_mstr,description,icd9cm_code_id", Trim(masAltCPT4s(IPRC, iAltCPT4)), 0)
 									ReDim Preserve acTransTS(UBound(acTransTS) + 1)
 									acTransTS(UBound(acTransTS)) = New MITAREXTransTSType
 									With acTransTS(UBound(acTransTS))
@@ -208,7 +208,7 @@ Partial Public Class MITAREXManagedCare
 									Next objDiag
 
 									lEncDiagsCounter = lEncDiagsCounter + 1
-									sDesc = gcODBC.DBGetCodeFileDesc("mf_icd9cm_code_mstr,description,icd9cm_code_id", Trim(masAltCPT4s(IPRC, iAltCPT4)))
+									sDesc = gcODBC.DBGetCodeFileDesc("mf_icd9cm_code_mstr,description,icd9cm_code_id", Trim(masAltCPT4s(IPRC, iAltCPT4)), 0)
 									' bDiagExists ends True only when the collection had entries
 									' and none of them matched the code. Only then is the code
 									' added to the in-memory diagnoses, with seq_nbr taken from

@@ -56,7 +56,7 @@ Partial Public Class MITAREXManagedCare
             ProcessContEdit(MITAREXBizModel.ContractEditIDConstants.mmContractEditIDNoDefCOB1, meContractEditMod, nContractEditNum, bAutoAdjust, bHasUA)
 
             If bHasUA = True Then
-                AddError(MITAREXMisc.ActionIdConstants.mmActionIDBillAttention, "No default COB 1 found, no authorizations are required.", nContractEditNum)
+                AddError(ErrCodeMessageTypeEnum.mmErrCodeMessageBillAttention, "No default COB 1 found, no authorizations are required.", nContractEditNum)
             End If
 
             GoTo EndSub
@@ -343,7 +343,7 @@ EndSub:
         ' thru charges successfully.
         nRetVal = -1
         msPersonID = sPersonID
-        Charge.BeginServiceDate = gcODBC.DBFormat(sBeginServiceDate, MITAREXMisc.TransType.mmEdits, True)
+        Charge.BeginServiceDate = gcODBC.DBFormat(sBeginServiceDate, TransTypeFormat.tmDate, True)
 
         ' Get Patient Responsibility scenario
         nRetVal = SQL("Get Default COB1")
@@ -464,7 +464,7 @@ EndSub:
                     .Sql = "UPDATE patient_encounter SET pat_resp_date = '" & gcODBC.DBGetDateTime("YYYYMMDD") & "', modify_timestamp_tz = " & lTimezoneReference & " WHERE practice_id = '" & gcMisc.PracticeID & "' AND enc_id = '" & sSafeEncounterID & "' AND " & gcODBC.GetDBIsBlankOrNull("pat_resp_date") & ""
                 End With
             End If
-            atOpenType(1).Signature = MITAREXTransTSType.SignatureConstants.mmEnconPL
+            atOpenType(1).Signature = SignatureFormat.mmSigPartial
             nRetVal = gcMisc.Process(gcODBC.DBExecManyTS(atOpenType, False, False))
         End If
 

@@ -688,8 +688,8 @@ Public Class MITAREXTransApproval
         Try
             ' The incoming dates are normalised through mm/dd/yyyy and then to the database
             ' date form before they are embedded in the updates.
-            sBatchDate = gcODBC.DBFormat(VB6.Format(sBatchDate, "mm/dd/yyyy"), TransTypeFormat.mmDBDate)
-            sBatchGrpDate = gcODBC.DBFormat(VB6.Format(sBatchGrpDate, "mm/dd/yyyy"), TransTypeFormat.mmDBDate)
+            sBatchDate = gcODBC.DBFormat(VB6.Format(sBatchDate, "mm/dd/yyyy"), TransTypeFormat.mmDBDate, True)
+            sBatchGrpDate = gcODBC.DBFormat(VB6.Format(sBatchGrpDate, "mm/dd/yyyy"), TransTypeFormat.mmDBDate, True)
 
             aSQL(1) = New MITAREXTransTSType
             ' The group and the batch both get status 05 in the same DBExecManyTS call.
@@ -797,8 +797,8 @@ Public Class MITAREXTransApproval
         Try
             ' Both dates are reformatted once here, so the hold checks and the updates below
             ' all receive the mmDBDate form.
-            sBatchDate = gcODBC.DBFormat(VB6.Format(sBatchDate, "mm/dd/yyyy"), TransTypeFormat.mmDBDate)
-            sBatchGrpDate = gcODBC.DBFormat(VB6.Format(sBatchGrpDate, "mm/dd/yyyy"), TransTypeFormat.mmDBDate)
+            sBatchDate = gcODBC.DBFormat(VB6.Format(sBatchDate, "mm/dd/yyyy"), TransTypeFormat.mmDBDate, True)
+            sBatchGrpDate = gcODBC.DBFormat(VB6.Format(sBatchGrpDate, "mm/dd/yyyy"), TransTypeFormat.mmDBDate, True)
             sCurrDate = gcODBC.DBGetDateTime("YYYYMMDD")
 
             ' An ordinary batch has its hold cleared. The TRAH batch is never released, only

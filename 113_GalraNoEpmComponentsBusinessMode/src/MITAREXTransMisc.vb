@@ -1291,7 +1291,6 @@ PROC_ERR:
 		Dim cCalcPaidAmount As Decimal
 
 		Dim objTemplate As MITAREXManagedCare
-		Dim objEventSetting As MITAREXEventSetting
 
 		Dim bAdjCodeSet As Boolean
 
@@ -1528,7 +1527,7 @@ PROC_ERR:
 					.DBAmount = cAdjTotPaidAmt
 				End With
 			End If
-			objTransaction.RaiseDetailChange()
+			objTransaction.RaiseDetailChange(Nothing)
 		End If
 
 		' Alerts collected while suppressed are shown only on normal completion. Early exits and
@@ -2348,11 +2347,11 @@ PROC_ERR:
 	Friend Shared Sub SetPlaceOfService(ByVal charge As MITAREXCharge, ByVal simPlaceOfServiceCode As String, ByVal simFacilityPrice As String, ByVal simNonfacilityPrice As String)
 		' These overloads pass Nothing for the user-defined prices, so both user-defined unit
 		' prices become 0.
-		SetPlaceOfService(charge, Nothing, simPlaceOfServiceCode, gcODBC.DBGetCodeFileDesc("ct_place_serv", simPlaceOfServiceCode), simFacilityPrice, simNonfacilityPrice, GetEncounterLocationPOS(charge), Nothing, Nothing, Nothing, Nothing)
+		SetPlaceOfService(charge, Nothing, simPlaceOfServiceCode, gcODBC.DBGetCodeFileDesc("ct_place_serv", simPlaceOfServiceCode, 0), simFacilityPrice, simNonfacilityPrice, GetEncounterLocationPOS(charge), Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Friend Shared Sub SetPlaceOfService(ByVal charge As MITAREXCharge, ByVal exception As MITAREXException, ByVal simPlaceOfServiceCode As String, ByVal simFacilityPrice As String, ByVal simNonfacilityPrice As String)
-		SetPlaceOfService(charge, exception, simPlaceOfServiceCode, gcODBC.DBGetCodeFileDesc("ct_place_serv", simPlaceOfServiceCode), simFacilityPrice, simNonfacilityPrice, GetEncounterLocationPOS(charge), Nothing, Nothing, Nothing, Nothing)
+		SetPlaceOfService(charge, exception, simPlaceOfServiceCode, gcODBC.DBGetCodeFileDesc("ct_place_serv", simPlaceOfServiceCode, 0), simFacilityPrice, simNonfacilityPrice, GetEncounterLocationPOS(charge), Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Friend Shared Sub SetPlaceOfService(ByVal charge As MITAREXCharge, ByVal simPlaceOfServiceCode As String, ByVal simPlaceOfService As String, ByVal simFacilityPrice As String, ByVal simNonfacilityPrice As String)
@@ -2430,7 +2429,7 @@ PROC_ERR:
 
 				If Not String.IsNullOrEmpty(exception.PlaceOfService) Then
 					.PlaceOfServiceCode = exception.PlaceOfService
-					.PlaceOfService = gcODBC.DBGetCodeFileDesc("ct_place_serv", exception.PlaceOfService)
+					.PlaceOfService = gcODBC.DBGetCodeFileDesc("ct_place_serv", exception.PlaceOfService, 0)
 					facilityPriceEx = True
 				End If
 				If Not String.IsNullOrEmpty(exception.FacilityAmount) Then
@@ -2468,13 +2467,13 @@ PROC_ERR:
 				' next.
 				If encounter IsNot Nothing AndAlso Not String.IsNullOrEmpty(encounter.FacilityLocationID) Then
 					.PlaceOfServiceCode = encounter.FacilityLocationPOS
-					.PlaceOfService = IIf(Not String.IsNullOrEmpty(.PlaceOfServiceCode), gcODBC.DBGetCodeFileDesc("ct_place_serv", .PlaceOfServiceCode), Nothing)
+					.PlaceOfService = IIf(Not String.IsNullOrEmpty(.PlaceOfServiceCode), gcODBC.DBGetCodeFileDesc("ct_place_serv", .PlaceOfServiceCode, 0), Nothing)
 				End If
 			End If
 
 			If String.IsNullOrEmpty(.PlaceOfServiceCode) AndAlso Not String.IsNullOrEmpty(encounterLocationPOS) Then
 				.PlaceOfServiceCode = encounterLocationPOS
-				.PlaceOfService = IIf(Not String.IsNullOrEmpty(.PlaceOfServiceCode), gcODBC.DBGetCodeFileDesc("ct_place_serv", .PlaceOfServiceCode), Nothing)
+				.PlaceOfService = IIf(Not String.IsNullOrEmpty(.PlaceOfServiceCode), gcODBC.DBGetCodeFileDesc("ct_place_serv", .PlaceOfServiceCode, 0), Nothing)
 			End If
 			' set pricing
 			If gcODBC.DBGetCodeTableAttribute1("place_serv", .PlaceOfServiceCode) = "Y" Then

@@ -60,7 +60,7 @@ Partial Public Class MITAREXTransaction
                 " from accounts " & _
                 " where practice_id = td.practice_id and acct_id = td.source_id),'')" & _
                 " ELSE 'NOT V' END src_nbr, td.source_type, t.batch_item_nbr "
-            .set_FormatCol(1, TransTypeFormat.mmNumberLeft)
+            .FormatCol(1) = TransTypeFormat.mmNumberLeft
             ' Every literal is quoted by doubling its single quotes before it is concatenated into
             ' the SQL.
             .Where = "where t.practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & _
@@ -251,7 +251,7 @@ L1:
                       " where practice_id = td.practice_id and acct_id = td.source_id),'') " &
                       " ELSE 'NOT V' END src_nbr, td.source_type "
 
-            .set_FormatCol(1, TransTypeFormat.mmNumberLeft)
+            .FormatCol(1) = TransTypeFormat.mmNumberLeft
             .Where = "where t.practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") &
                 "' and td.practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and t.trans_id = td.trans_id"
 
@@ -496,10 +496,10 @@ L1:
             .Trans = "SELECT"
             .Table = "transactions t left join user_mstr um1 on t.created_by = um1.user_id left join user_mstr um2 on t.created_by = um2.user_id "
             .Columns = "um1.first_name, um1.mi, um1.last_name, t.create_timestamp, um2.first_name, um2.mi, um2.last_name, t.modify_timestamp "
-            .set_FormatCol(1, TransTypeFormat.mmString)
-            .set_FormatCol(2, TransTypeFormat.mmHyphen)
-            .set_FormatCol(3, TransTypeFormat.mmString)
-            .set_FormatCol(4, TransTypeFormat.mmHyphen)
+            .FormatCol(1) = TransTypeFormat.mmString
+            .FormatCol(2) = TransTypeFormat.mmHyphen
+            .FormatCol(3) = TransTypeFormat.mmString
+            .FormatCol(4) = TransTypeFormat.mmHyphen
             .Where = "WHERE t.practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' AND t.trans_id = '" & Replace(Me.Id, "'", "''") & "'"
             ' The source filter is added only when SourceID is non-empty; otherwise the
             ' transaction is matched by practice and trans_id alone.

@@ -394,7 +394,7 @@ Public Class NGEPMEncounterChange
             Dim lprimPayer As Integer = 0
             Dim MgdCarePatient As New MITAREXPatient
             Dim bServiceDateChgForChgPeriod As Boolean = False
-            Dim oFinancialManager As New GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager(Nothing)
+            Dim oFinancialManager As New GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager()
             Dim encIds As New List(Of Guid)
             ApprovalEncChangeProcess = False
 
@@ -582,7 +582,7 @@ ERROR_:
             Dim MgdCarePatient As New MITAREXPatient
             Dim bServiceDateChgForChgPeriod As Boolean = False
             Dim bSystemChargeCode As Boolean = False
-            Dim oFinancialManager As New GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager(Nothing)
+            Dim oFinancialManager As New GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager()
             Dim encIds As New List(Of Guid)
             Dim counterTran As Short
             Dim lctr As Short
@@ -1028,7 +1028,7 @@ ERROR_:
 
     Private Function RecalcEncounters(encounterIds As List(Of System.Guid), ByRef DiscountedEncs As List(Of Guid), Optional strpayer As String = Nothing, Optional ByRef bEncPayerChange As Boolean = False) As List(Of GalraNo.Contract.FinancialTransaction.FinancialTransactionResult)
         Dim FinancialTransactionResults As New List(Of GalraNo.Contract.FinancialTransaction.FinancialTransactionResult)
-        Dim oFinancialManager As New GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager(Nothing)
+        Dim oFinancialManager As New GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager()
         If IsNothing(oFinancialManager) Then
             Return Nothing
         End If

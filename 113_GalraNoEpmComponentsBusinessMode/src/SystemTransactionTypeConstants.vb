@@ -11,4 +11,9 @@ Public Enum SystemTransactionTypeConstants
     mmSystemTransUnappTransfer = 5
     mmSystemTransUnappUsage = 6
     mmSystemTransUnappCCcreditOffset = 7
+    ' Other names the callers use: a void, and the card-credit offset of an unapplied amount; and
+    ' the unapplied amount of a visit.
+    mmSystemVoidTransaction = mmSystemTransVoid
+    mmTRansSysCCforUnapp = mmSystemTransUnappCCcreditOffset
+    mmTRansVisitUnApp = 8
 End Enum

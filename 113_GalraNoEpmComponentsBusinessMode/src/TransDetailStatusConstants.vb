@@ -15,4 +15,6 @@ Public Enum TransDetailStatusConstants
     mmTransDetailStatusForToSec = 9
     mmTransDetailStatusForToTert = 10
     mmTransDetailStatusSetToPrim = 11
+    ' Another name the callers use for a null status.
+    mmTransDetailStatusNull = mmTransDetailStatusNullString
 End Enum

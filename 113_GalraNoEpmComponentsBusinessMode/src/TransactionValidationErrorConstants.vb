@@ -26,4 +26,10 @@ Public Enum TransactionValidationErrorConstants
     mmTransErrAdjExceedsUnappliedAmount = 67108864 'In Use
     mmTransErrChargeNotBalanced = 134217728 ' Charge Not Balanced for Charge Entry
     mmTransErrPayExceedsUnappliedAmount = 268435456 'In Use
+    ' Other names the callers use for a missing date, amount and code; and a required field left
+    ' blank.
+    mmTransErrMissingTransDate = mmTransErrMissingDate
+    mmTransErrMissingTransAmount = mmTransErrMissingAmt
+    mmTransErrMissingTransCode = mmTransErrMissingCode
+    mmTransErrMissingRequiredData = 8192
 End Enum

@@ -425,7 +425,7 @@ Public Class NGEPMCFT1Segment
 End Class
 
 ''' <summary>
-''' Only CompanyName implements _IGuarantor. Every getter returns an empty string and every setter
+''' Empty implementation of _IGuarantor: every getter returns an empty string and every setter
 ''' discards its value.
 ''' </summary>
 Public Class IGuarantor
@@ -439,10 +439,7 @@ Public Class IGuarantor
         End Set
     End Property
 
-    ''' <summary>
-    ''' This member is not part of _IGuarantor and, like the name members, always reads as empty.
-    ''' </summary>
-    Public Property Id As String
+    Public Property Id As String Implements _IGuarantor.Id
         Get
             Return String.Empty
         End Get
@@ -450,7 +447,7 @@ Public Class IGuarantor
         End Set
     End Property
 
-    Public Property FirstName As String
+    Public Property FirstName As String Implements _IGuarantor.FirstName
         Get
             Return String.Empty
         End Get
@@ -458,7 +455,7 @@ Public Class IGuarantor
         End Set
     End Property
 
-    Public Property MiddleName As String
+    Public Property MiddleName As String Implements _IGuarantor.MiddleName
         Get
             Return String.Empty
         End Get
@@ -466,7 +463,7 @@ Public Class IGuarantor
         End Set
     End Property
 
-    Public Property LastName As String
+    Public Property LastName As String Implements _IGuarantor.LastName
         Get
             Return String.Empty
         End Get

@@ -319,88 +319,88 @@ Partial Module modBusinessModel
                         "post_ind, post_date, tracking_desc_40, transfer_id, transfer_type, " &
                         " link_id, closing_date, override_closing_date, person_payer_id, disc_spread_type, disc_spread_percent, disc_level "
 
-                .set_Vars(TransStructure.trans_id, sTransID)
-                .set_Vars(TransStructure.practice_id, gcMisc.PracticeID)
-                .set_Vars(TransStructure.source_id, sSourceID)
-                .set_VarFormat(TransStructure.source_id, TransTypeFormat.TNString)
-                .set_Vars(TransStructure.source_type, sSourceType)
-                .set_Vars(TransStructure.batch_nbr, sBatchNbr)
-                .set_Vars(TransStructure.batch_date, sToday)
+                .Vars(TransStructure.trans_id) = sTransID
+                .Vars(TransStructure.practice_id) = gcMisc.PracticeID
+                .Vars(TransStructure.source_id) = sSourceID
+                .VarFormat(TransStructure.source_id) = TransTypeFormat.TNString
+                .Vars(TransStructure.source_type) = sSourceType
+                .Vars(TransStructure.batch_nbr) = sBatchNbr
+                .Vars(TransStructure.batch_date) = sToday
                 ' A batch item number is fetched for each header created.
-                .set_Vars(TransStructure.batch_item_nbr, BizAutoAdjGetBatchItemNbr(sBatchNbr, False, ""))
-                .set_Vars(TransStructure.person_id, sPersonID)
-                .set_VarFormat(TransStructure.person_id, TransTypeFormat.TNString)
-                .set_Vars(TransStructure.insured_person_id, sInsuredPersonID)
-                .set_VarFormat(TransStructure.insured_person_id, TransTypeFormat.TNString)
+                .Vars(TransStructure.batch_item_nbr) = BizAutoAdjGetBatchItemNbr(sBatchNbr, False, "")
+                .Vars(TransStructure.person_id) = sPersonID
+                .VarFormat(TransStructure.person_id) = TransTypeFormat.TNString
+                .Vars(TransStructure.insured_person_id) = sInsuredPersonID
+                .VarFormat(TransStructure.insured_person_id) = TransTypeFormat.TNString
                 ' "NULL", "SELF" and an empty payer all store a null payer_id. The same test
                 ' picks source below, so the two columns always agree.
                 If sPayerID = "NULL" Or sPayerID = "SELF" Or sPayerID = Nothing Then
-                    .set_Vars(TransStructure.payer_id, Nothing)
+                    .Vars(TransStructure.payer_id) = Nothing
                 Else
-                    .set_Vars(TransStructure.payer_id, sPayerID)
+                    .Vars(TransStructure.payer_id) = sPayerID
 
                 End If
-                .set_VarFormat(TransStructure.payer_id, TransTypeFormat.TNString)
-                .set_Vars(TransStructure.tran_date, sToday)
-                .set_Vars(TransStructure.Type, "A") ' VSTS34281
+                .VarFormat(TransStructure.payer_id) = TransTypeFormat.TNString
+                .Vars(TransStructure.tran_date) = sToday
+                .Vars(TransStructure.Type) = "A" ' VSTS34281
                 ' VSTS27925
                 If sDiscLevel = TransDiscLevelConstants.mmTransDiscLevelEncounter Or sDiscLevel = TransDiscLevelConstants.mmTransDiscLevelLineItem Then
                     If Len(sTranAdjAmt) = 0 Then
-                        .set_Vars(TransStructure.tran_amt, sAdjAmt)
+                        .Vars(TransStructure.tran_amt) = sAdjAmt
                     Else
-                        .set_Vars(TransStructure.tran_amt, sTranAdjAmt)
+                        .Vars(TransStructure.tran_amt) = sTranAdjAmt
                     End If
                 Else
                     If Len(sTranAdjAmt) = 0 Then
-                        .set_Vars(TransStructure.tran_amt, sAdjAmt)
+                        .Vars(TransStructure.tran_amt) = sAdjAmt
                     Else
-                        .set_Vars(TransStructure.tran_amt, sTranAdjAmt)
+                        .Vars(TransStructure.tran_amt) = sTranAdjAmt
 
                     End If
                 End If
-                .set_VarFormat(TransStructure.tran_amt, TransTypeFormat.TDNumber)
-                .set_Vars(TransStructure.tran_code_id, sTranCodeID)
-                .set_VarFormat(TransStructure.tran_code_id, TransTypeFormat.TNString)
-                .set_Vars(TransStructure.billed_amt, sBilledAmt)
-                .set_VarFormat(TransStructure.billed_amt, TransTypeFormat.TDNumber)
-                .set_Vars(TransStructure.approved_amt, sAllowedAmt)
-                .set_VarFormat(TransStructure.approved_amt, TransTypeFormat.TDNumber)
+                .VarFormat(TransStructure.tran_amt) = TransTypeFormat.TDNumber
+                .Vars(TransStructure.tran_code_id) = sTranCodeID
+                .VarFormat(TransStructure.tran_code_id) = TransTypeFormat.TNString
+                .Vars(TransStructure.billed_amt) = sBilledAmt
+                .VarFormat(TransStructure.billed_amt) = TransTypeFormat.TDNumber
+                .Vars(TransStructure.approved_amt) = sAllowedAmt
+                .VarFormat(TransStructure.approved_amt) = TransTypeFormat.TDNumber
                 If sPayerID = "NULL" Or sPayerID = "SELF" Or sPayerID = Nothing Then
-                    .set_Vars(TransStructure.source, "P")
+                    .Vars(TransStructure.source) = "P"
                 Else
-                    .set_Vars(TransStructure.source, "T")
+                    .Vars(TransStructure.source) = "T"
 
                 End If
-                .set_Vars(TransStructure.post_ind, "Y")
-                .set_Vars(TransStructure.post_date, sToday)
-                .set_Vars(TransStructure.tracking_desc_40, sBatchDesc)
-                .set_Vars(TransStructure.transfer_id, Nothing)
-                .set_VarFormat(TransStructure.transfer_id, TransTypeFormat.TNString)
-                .set_Vars(TransStructure.transfer_type, Nothing)
-                .set_Vars(TransStructure.link_id, Nothing)
-                .set_VarFormat(TransStructure.link_id, TransTypeFormat.TNString)
-                .set_Vars(TransStructure.closing_date, sClosingDate)
-                .set_VarFormat(TransStructure.closing_date, TransTypeFormat.TNString)
-                .set_Vars(TransStructure.override_closing_date, sOverrideClosingDate)
-                .set_VarFormat(TransStructure.override_closing_date, TransTypeFormat.TNString)
-                .set_Vars(TransStructure.person_payer_id, sPersonPayerID)
-                .set_VarFormat(TransStructure.person_payer_id, TransTypeFormat.TNString)
-                .set_Vars(TransStructure.disc_spread_type, CStr(sDiscSpreadType))
-                .set_VarFormat(TransStructure.disc_spread_type, TransTypeFormat.TNString)
+                .Vars(TransStructure.post_ind) = "Y"
+                .Vars(TransStructure.post_date) = sToday
+                .Vars(TransStructure.tracking_desc_40) = sBatchDesc
+                .Vars(TransStructure.transfer_id) = Nothing
+                .VarFormat(TransStructure.transfer_id) = TransTypeFormat.TNString
+                .Vars(TransStructure.transfer_type) = Nothing
+                .Vars(TransStructure.link_id) = Nothing
+                .VarFormat(TransStructure.link_id) = TransTypeFormat.TNString
+                .Vars(TransStructure.closing_date) = sClosingDate
+                .VarFormat(TransStructure.closing_date) = TransTypeFormat.TNString
+                .Vars(TransStructure.override_closing_date) = sOverrideClosingDate
+                .VarFormat(TransStructure.override_closing_date) = TransTypeFormat.TNString
+                .Vars(TransStructure.person_payer_id) = sPersonPayerID
+                .VarFormat(TransStructure.person_payer_id) = TransTypeFormat.TNString
+                .Vars(TransStructure.disc_spread_type) = CStr(sDiscSpreadType)
+                .VarFormat(TransStructure.disc_spread_type) = TransTypeFormat.TNString
                 ' A line-item discount with no transaction percent falls back to the detail
                 ' percent.
                 If sDiscLevel = TransDiscLevelConstants.mmTransDiscLevelLineItem And sTranPercent = Nothing Then
-                    .set_Vars(TransStructure.disc_spread_percent, sDetailPercent)
+                    .Vars(TransStructure.disc_spread_percent) = sDetailPercent
                 Else
-                    .set_Vars(TransStructure.disc_spread_percent, sTranPercent)
+                    .Vars(TransStructure.disc_spread_percent) = sTranPercent
                 End If
-                .set_VarFormat(TransStructure.disc_spread_percent, TransTypeFormat.TNString)
-                .set_VarFormat(TransStructure.disc_level, TransTypeFormat.TNString)
+                .VarFormat(TransStructure.disc_spread_percent) = TransTypeFormat.TNString
+                .VarFormat(TransStructure.disc_level) = TransTypeFormat.TNString
                 ' For any other discount level, disc_level is given no value here.
                 If sDiscLevel = TransDiscLevelConstants.mmTransDiscLevelEncounter Then
-                    .set_Vars(TransStructure.disc_level, "E")
+                    .Vars(TransStructure.disc_level) = "E"
                 ElseIf sDiscLevel = TransDiscLevelConstants.mmTransDiscLevelLineItem Then
-                    .set_Vars(TransStructure.disc_level, "L")
+                    .Vars(TransStructure.disc_level) = "L"
                 End If
 
                 .GenSQL = True
@@ -428,29 +428,29 @@ Partial Module modBusinessModel
 
             ' This is either the header created above or the caller's existing header. It ties
             ' the detail row to that transaction.
-            .set_Vars(TransDetailStructure.trans_id, sTransID)
-            .set_Vars(TransDetailStructure.charge_id, sChargeId)
-            .set_Vars(TransDetailStructure.practice_id, gcMisc.PracticeID)
-            .set_Vars(TransDetailStructure.source_id, sSourceID)
-            .set_Vars(TransDetailStructure.source_type, sSourceType)
-            .set_Vars(TransDetailStructure.Description, Nothing)
-            .set_Vars(TransDetailStructure.allowed_amt, sAllowedAmt)
-            .set_VarFormat(TransDetailStructure.allowed_amt, TransTypeFormat.TDNumber)
+            .Vars(TransDetailStructure.trans_id) = sTransID
+            .Vars(TransDetailStructure.charge_id) = sChargeId
+            .Vars(TransDetailStructure.practice_id) = gcMisc.PracticeID
+            .Vars(TransDetailStructure.source_id) = sSourceID
+            .Vars(TransDetailStructure.source_type) = sSourceType
+            .Vars(TransDetailStructure.Description) = Nothing
+            .Vars(TransDetailStructure.allowed_amt) = sAllowedAmt
+            .VarFormat(TransDetailStructure.allowed_amt) = TransTypeFormat.TDNumber
             ' The detail row always carries sAdjAmt, even when the header used sTranAdjAmt.
-            .set_Vars(TransDetailStructure.adj_amt, sAdjAmt)
-            .set_VarFormat(TransDetailStructure.adj_amt, TransTypeFormat.TDNumber)
-            .set_Vars(TransDetailStructure.trans_status_dtl, "N")
-            .set_Vars(TransDetailStructure.reason_codes, Nothing)
-            .set_Vars(TransDetailStructure.post_ind, "Y")
-            .set_Vars(TransDetailStructure.rebill_ind, "N")
+            .Vars(TransDetailStructure.adj_amt) = sAdjAmt
+            .VarFormat(TransDetailStructure.adj_amt) = TransTypeFormat.TDNumber
+            .Vars(TransDetailStructure.trans_status_dtl) = "N"
+            .Vars(TransDetailStructure.reason_codes) = Nothing
+            .Vars(TransDetailStructure.post_ind) = "Y"
+            .Vars(TransDetailStructure.rebill_ind) = "N"
             ' The detail percent takes precedence here. The transaction percent is used only
             ' when the detail percent is empty.
             If Not sDetailPercent = Nothing Then
-                .set_Vars(TransDetailStructure.disc_percent, sDetailPercent)
+                .Vars(TransDetailStructure.disc_percent) = sDetailPercent
             Else
-                .set_Vars(TransDetailStructure.disc_percent, sTranPercent)
+                .Vars(TransDetailStructure.disc_percent) = sTranPercent
             End If
-            .set_VarFormat(TransDetailStructure.disc_percent, TransTypeFormat.TNString)
+            .VarFormat(TransDetailStructure.disc_percent) = TransTypeFormat.TNString
 
 
             .GenSQL = True

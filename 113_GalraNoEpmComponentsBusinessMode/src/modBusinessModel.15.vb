@@ -391,7 +391,7 @@ Partial Module modBusinessModel
             End If
 
             ' Posted only when a status was set, after the batch has run.
-            gcPlayBook.MMPostMessage(QBCalls.PlayBook_UpdateEncounterInvoiceStatus, , Nothing, sID)
+            gcPlayBook.MMPostMessage(QBCalls.PlayBook_UpdateEncounterInvoiceStatus, Nothing, Nothing, sID)
 
             ' Returns True only when a status change was worked out and the batch returned
             ' nonzero; every path that changes nothing leaves the default False.
@@ -543,7 +543,7 @@ BizSetDefaultTransCode_Error:
         With objDetail
             ' Claim types are compared by code-file description, not by code, and only crossover
             ' payers get the ForToSec status.
-            If gcODBC.DBGetCodeFileDesc("ct_claim_type", gcClaimMisc.ClaimType(ClaimTypeEnum.ctHCFASecondary)) = gcODBC.DBGetCodeFileDesc("ct_claim_type", objDetail.ParentTransaction.Payer.ClaimType) And objPayer.CrossOver Then
+            If gcODBC.DBGetCodeFileDesc("ct_claim_type", gcClaimMisc.ClaimType(ClaimTypeEnum.ctHCFASecondary), 0) = gcODBC.DBGetCodeFileDesc("ct_claim_type", objDetail.ParentTransaction.Payer.ClaimType, 0) And objPayer.CrossOver Then
                 BizGetSecondaryStatus = TransDetailStatusConstants.mmTransDetailStatusForToSec
             Else
                 BizGetSecondaryStatus = TransDetailStatusConstants.mmTransDetailStatusSetToSec

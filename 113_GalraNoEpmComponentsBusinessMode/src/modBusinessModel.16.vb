@@ -69,7 +69,7 @@ Partial Friend Module modBusinessModel
 		' Claim types are compared by their code-file descriptions, not their raw codes. The claim
 		' is forwarded only when the type matches "other" and the payer is a crossover; otherwise
 		' it is settled.
-		If gcODBC.DBGetCodeFileDesc("ct_claim_type", gcClaimMisc.ClaimType(Epm.Components.Claims.Misc.ClaimTypeEnum.cueNGOther), 0, Nothing) = gcODBC.DBGetCodeFileDesc("ct_claim_type", sClaimType, 0, Nothing) And objPayer.CrossOver = True Then
+		If gcODBC.DBGetCodeFileDesc("ct_claim_type", gcClaimMisc.ClaimType(ClaimTypeEnum.cueNGOther), 0, Nothing) = gcODBC.DBGetCodeFileDesc("ct_claim_type", sClaimType, 0, Nothing) And objPayer.CrossOver = True Then
 			BizGetTertiaryStatus = TransDetailStatusConstants.mmTransDetailStatusForToTert
 		Else
 			BizGetTertiaryStatus = TransDetailStatusConstants.mmTransDetailStatusSetToTert

@@ -404,7 +404,7 @@ ERROR_HANDLER:
     ''' and do not propagate as thrown exceptions.
     ''' </summary>
     Public Function BizTaxRateByEncounter(ByVal practiceId As String, ByVal encounterId As Guid) As Boolean
-        Dim m As New EpmFinancialTransactionManager(Nothing)
+        Dim m As New EpmFinancialTransactionManager()
         Try
             m.CreateTaxChargesWithEncounterId(encounterId, practiceId)
         Catch ex As ApplicationException
@@ -418,7 +418,7 @@ ERROR_HANDLER:
     End Function
 
     Public Function BizTaxRateByInvoice(ByVal practiceId As String, ByVal invoiceId As Guid) As Boolean
-        Dim m As New EpmFinancialTransactionManager(Nothing)
+        Dim m As New EpmFinancialTransactionManager()
         Try
             m.CreateTaxChargesWithInvoiceId(invoiceId, practiceId)
         Catch ex As ApplicationException
@@ -437,7 +437,7 @@ ERROR_HANDLER:
     Public Function BizTaxRateByLineItem(charge As MITAREXCharge) As Boolean
         Try
             If Not charge Is Nothing Then
-                Dim m As New EpmFinancialTransactionManager(Nothing)
+                Dim m As New EpmFinancialTransactionManager()
                 If TypeOf charge.Parent Is MITAREXEncounter Then
                     ' Guid.Parse throws FormatException for a malformed id. That is not an
                     ' ApplicationException, so it is handled by the general error branch.
@@ -461,7 +461,7 @@ ERROR_HANDLER:
     Public Function BizRecalcChargeForEncounter(charge As MITAREXCharge, Optional ByVal bEditCharge As Boolean = False) As Boolean
         Try
             If Not charge Is Nothing Then
-                Dim m As New EpmFinancialTransactionManager(Nothing)
+                Dim m As New EpmFinancialTransactionManager()
                 Dim results As New List(Of FinancialTransactionResult)
                 results = m.RecalculateChargeForEncounter(Guid.Parse(charge.Id), Guid.Parse(charge.Parent.EncounterID), bEditCharge)
                 ' This only ever sets the parent's flag to True; it never clears a flag that is

@@ -303,7 +303,7 @@ PROC_ERR:
             If MyTotal <> 0.0 Then 'report to the user on the number of sliding fee adjustments (if any)that were reversed
 
                 ' The invoice status is set to "V" only when something was actually reversed.
-                trans.UpdateEncounterInvoiceStatus(sEncounterID, "V")
+                trans.UpdateEncounterInvoiceStatus(sEncounterID, "V", vbNullString)
 
                 Call ProcessContEdit(13, 4, 0, bTS, bEditNum)
 

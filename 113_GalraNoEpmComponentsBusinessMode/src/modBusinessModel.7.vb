@@ -101,10 +101,10 @@ PROC_ERR:
     Public Sub BizLoadTranCodeCache()
         Dim lStatus As Short
         If (Not mbTranCodeCacheLoaded) Then
-            lStatus = gcODBC.DBLoadCodeListFileArray(masThirdPartyPayCodes, "mfTCM2,C,T")
-            lStatus = gcODBC.DBLoadCodeListFileArray(masSelfPayPayCodes, "mfTCM2,C,P")
-            lStatus = gcODBC.DBLoadCodeListFileArray(masThirdPartyAdjCodes, "mfTCM3,C,T")
-            lStatus = gcODBC.DBLoadCodeListFileArray(masSelfPayAdjCodes, "mfTCM3,C,P")
+            lStatus = gcODBC.DBLoadCodeListFileArray(masThirdPartyPayCodes, "mfTCM2,C,T", 0)
+            lStatus = gcODBC.DBLoadCodeListFileArray(masSelfPayPayCodes, "mfTCM2,C,P", 0)
+            lStatus = gcODBC.DBLoadCodeListFileArray(masThirdPartyAdjCodes, "mfTCM3,C,T", 0)
+            lStatus = gcODBC.DBLoadCodeListFileArray(masSelfPayAdjCodes, "mfTCM3,C,P", 0)
             mbTranCodeCacheLoaded = True
         End If
     End Sub

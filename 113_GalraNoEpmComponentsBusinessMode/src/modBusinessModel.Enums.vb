@@ -26,6 +26,8 @@ Partial Public Class MITAREXManagedCare
     mmSQLReturnContractOutOfRangeCPT4Date
     mmSQLReturnCPT4OutOfRangeContractDate
     mmSQLReturnUseContractExcAsBase
+    ' A query failed.
+    mmSQLReturnDatabaseError
   End Enum
 
 End Class

@@ -110,7 +110,7 @@ Friend Module modODBCLayer
             ' Set before the cache load, so an error raised there reaches L1 with True.
             bOk = True
             'UPGRADE_WARNING: Couldn't resolve default property of object gcMisc.LoadZendeZaINICache. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            gcMisc.LoadZendeZaINICache()
+            gcMisc.LoadMicroMedINICache()
         Else
             '     Use DataServer
             'UPGRADE_WARNING: Couldn't resolve default property of object gcMisc.WriteToDebugLogFile. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'

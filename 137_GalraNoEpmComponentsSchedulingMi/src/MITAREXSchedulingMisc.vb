@@ -207,7 +207,7 @@ Public Class MITAREXSchedulingMisc
             'only return user resources from user_resource_preferences table when using the new scheduler
             '1st appointment book is the display
 
-            If mcODBC.GetASPref(App.PreferenceKeyID.NEW_SCHEDULER, False) Then
+            If mcODBC.GetASPref(App.PreferenceKeyID.mmASPreferredResourcesInd, False) Then
                 .Where = .Where & " and r.resource_id in (select resource_id from user_resource_preferences sur where sur.practice_id = r.practice_id and sur.user_id = " & mcMisc.User & ")"
             End If
 
@@ -379,7 +379,7 @@ Public Class MITAREXSchedulingMisc
             .VarColumns = "appt_status"
             .Where = "where practice_id = '" & mcMisc.PracticeID & "' and appt_id = '" & sApptID & "'"
             .Vars(1) = vbNullString
-            .Signature = UserOnly
+            .Signature = SignatureFormat.mmSigPartial
         End With
 
         iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTrans, oTrans, Nothing))
@@ -836,7 +836,7 @@ ErrorHandler:
                         .Vars(1) = "N"
                         .Vars(2) = mcODBC.DBGetDateTime("YYYYMMDD")
                         .Vars(3) = msCancelRecallPlanStatus
-                        .Signature = UserOnly
+                        .Signature = SignatureFormat.mmSigPartial
                     End With
                     iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTrans, oTrans, Nothing))
                     Array.Clear(vTrans, 0, vTrans.Length)
@@ -919,7 +919,7 @@ ErrorHandler:
                         .VarColumns = .VarColumns & ", enc_id"
                         .Vars(3) = CStr(sEncounterID)
                     End If
-                    .Signature = UserOnly
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
 
                 iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTrans, oTrans, Nothing))
@@ -950,7 +950,7 @@ ErrorHandler:
                             .VarColumns = .VarColumns & ", enc_id"
                             .Vars(3) = CStr(sEncounterID)
                         End If
-                        .Signature = UserOnly
+                        .Signature = SignatureFormat.mmSigPartial
                     End With
 
                     iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTrans, oTrans, Nothing))
@@ -976,7 +976,7 @@ ErrorHandler:
                             .Where = .Where & " and (delete_ind IS NULL or delete_ind <> 'Y')"
                             .VarColumns = "enc_id"
                             .Vars(1) = CStr(sEncounterID)
-                            .Signature = UserOnly
+                            .Signature = SignatureFormat.mmSigPartial
                         End With
                         iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTrans, oTrans, Nothing))
                         oTrans = Nothing
@@ -1011,7 +1011,7 @@ ErrorHandler:
                     .VarColumns = .VarColumns & ", enc_id"
                     .Vars(3) = CStr(sEncounterID)
                 End If
-                .Signature = UserOnly
+                .Signature = SignatureFormat.mmSigPartial
             End With
 
             iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTrans, oTrans, Nothing))
@@ -1184,7 +1184,7 @@ ExitNow:
             Case 1
                 UpdateKeptAppt(sList, sEncounterID)
                 AutoUpdateAppt(sList, sEncounterID)
-                mcPlaybook.MMPostMessage(QBCalls.apptbknew, Nothing)
+                mcPlaybook.MMPostMessage(QBCalls.mmWRRefreshScheduler, Nothing)
 
             Case Else
                 Dim frmTmp As New frmApptLink(mcMisc, mcODBC, mcPlaybook)
@@ -1549,11 +1549,11 @@ ErrorHandler:
                 End With
                 With vTransTS(2)
                     .Sql = "update appointments set delete_ind = 'Y' where practice_id = '" & mcMisc.PracticeID & "' and appt_id = '" & sApptID & "'"
-                    .Signature = UpdateOnly
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
                 With vTransTS(3)
                     .Sql = "update appointment_members set delete_ind = 'Y' where practice_id = '" & mcMisc.PracticeID & "' and appt_id = '" & sApptID & "'"
-                    .Signature = UpdateOnly
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
 
                 iReturn = mcMisc.Process(mcODBC.DBExecManyTS(vTransTS, False, False))
@@ -1561,7 +1561,7 @@ ErrorHandler:
                 oActionTasks.CheckDeletedAppt(sApptID)
 
                 'MITS 17932, 17061
-                If Not bTempAppt And mcODBC.GetPracticePref(App.PreferenceKeyID.DELETE_OPEN_APPOINTMENT_A, False) Then
+                If Not bTempAppt And mcODBC.GetPracticePref(App.PreferenceKeyID.mmASRealTimeWaitlistProcessing, False) Then
                     AutoCreateWaitlistTasksForOpenSlots(Trim(vData_A(3, 1)), Trim(vData_A(7, 1)), Trim(vData_A(8, 1)), CShort(Trim(vData_A(9, 1))), vData2_A, Trim(vData_A(10, 1)))
                 End If
 
@@ -1759,7 +1759,7 @@ ExitNowFalse:
         If UCase(sApptKept) = "Y" Then
             sApptStatusDesc = "Kept"
         Else
-            If DateValue(mcODBC.DBFormat(sApptDate, TransTypeFormat.YYYYMMM_AND_DD, True)) < _
+            If DateValue(mcODBC.DBFormat(sApptDate, TransTypeFormat.mmFormatDateBizDocsList, True)) < _
                DateValue(mcODBC.DBGetDateTime("MM/DD/YYYY")) Then
                 sApptStatusDesc = "No Show"
             Else
@@ -1897,7 +1897,7 @@ ExitNowFalse:
                 .Where = "where r.practice_id = '" & mcMisc.PracticeID _
                        & "' and (isnull(r.delete_ind,'') <> 'Y' or (r.resource_id = '" & sHiddenID & "'))"
             End If
-            If mcODBC.GetASPref(App.PreferenceKeyID.NEW_SCHEDULER, False) Then
+            If mcODBC.GetASPref(App.PreferenceKeyID.mmASPreferredResourcesInd, False) Then
                 .Where = .Where & " and r.resource_id in (select resource_id from user_resource_preferences sur where sur.practice_id = r.practice_id and sur.user_id = " & mcMisc.User & ")"
             End If
 
@@ -2097,7 +2097,7 @@ ErrorHandler:
         vData_A = Nothing
         vData2_A = Nothing
 
-        If (sStartDate & sBeginTime) < (mcODBC.DBGetDateTime("YYYYMMDD") & mcMisc.ComputeEndTime(mcODBC.DBFormat(mcODBC.DBGetDateTime("TIME"), TransTypeFormat.TIME, False), CShort(mcODBC.GetPracticePref(App.PreferenceKeyID.REAL_TIME_APPOINTMENT_PROCESSING_LIMIT, False)))) Then GoTo ExitNow
+        If (sStartDate & sBeginTime) < (mcODBC.DBGetDateTime("YYYYMMDD") & mcMisc.ComputeEndTime(mcODBC.DBFormat(mcODBC.DBGetDateTime("TIME"), TransTypeFormat.mmFormatTimeChar4, False), CShort(mcODBC.GetPracticePref(App.PreferenceKeyID.mmASDisRtTimeInd, False)))) Then GoTo ExitNow
 
         For iCount = 1 To UBound(asResources, 1)
 
@@ -2192,7 +2192,7 @@ ErrorHandler:
                                 .Vars(2) = sBeginTime
                                 .Vars(3) = mcMisc.ComputeEndTime(sBeginTime, iWaitlistDuration)
                                 .Vars(4) = asResources(iCount, 1)
-                                .Signature = UserOnly
+                                .Signature = SignatureFormat.mmSigPartial
                             End With
 
                             iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTrans, oTrans, Nothing))
@@ -2253,7 +2253,7 @@ ErrorHandler:
             End If
             .VarColumns = "enc_id"
             .Vars(1) = CStr(sEncounterID)
-            .Signature = UserOnly
+            .Signature = SignatureFormat.mmSigPartial
         End With
 
         iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTrans, oTrans, Nothing))
@@ -2618,7 +2618,7 @@ ErrorHandler:
 
         If sResourceID = vbNullString Then GoTo ExitNow
 
-        If Not mcODBC.GetPracticePref(App.PreferenceKeyID.USE_RESOURCE_INTERVAL, False) Then
+        If Not mcODBC.GetPracticePref(App.PreferenceKeyID.mmASAllowTimeIntervalOverridesInd, False) Then
             Return CStr(mcODBC.GetPracticePref(App.PreferenceKeyID.PRACTICE_SCHED_UI_APPT_INTERVAL, False))
         End If
 
@@ -2962,7 +2962,7 @@ ErrorHandler:
                     .Table = "task_appointment_xref "
                     .VarColumns = "appointment_id "
                     .Where = "where task_id = " & Chr(39) & vData_A(1, iCount) & Chr(39)
-                    .Signature = UserOnly
+                    .Signature = SignatureFormat.mmSigPartial
                     .Vars(1) = sNewApptID
                 End With
                 iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTransTS, oTrans, Nothing))
@@ -3067,7 +3067,7 @@ ErrorHandler:
             .Where = "where appt_id = '" & sApptID & "' and practice_id = '" & mcMisc.PracticeID & "'"
             .VarColumns = "workflow_status"
             .Vars(1) = sWorkflowStatus
-            .Signature = UserOnly
+            .Signature = SignatureFormat.mmSigPartial
         End With
 
         iReturn = mcMisc.Process(mcODBC.DBTransSingle(vTransTS, oTrans, Nothing))

@@ -140,7 +140,7 @@ Friend Class frmAMToDo
 			End If
 			mbDirty = False
 			' Asks the task view to refresh so it shows the saved item.
-			mcPlaybook.MMPostMessage(Epm.Components.Playbook.QBCalls.qbRefreshTodoView)
+			mcPlaybook.MMPostMessage(Epm.Components.Playbook.QBCalls.mmWRRefreshToDoList, Me)
 			Me.Hide
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 		End If
@@ -166,7 +166,7 @@ Friend Class frmAMToDo
 		' loading ends.
 		ValidateData(False)
 		mbDirty = False
-		mcPlaybook.MMStatusMsg()
+		mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.mmStatusReady)
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 	End Sub
 	
@@ -257,7 +257,7 @@ Friend Class frmAMToDo
 					' Columns map in order to moTrans(1..3), and VarColumns map in order to
 					' Vars(1..n). Keep both lists aligned with the assignments below.
 					.Columns = "subject, description, completed_ind"
-					.Signature = Epm.Components.Odbc.SignatureFormat.sigAll
+					.Signature = Epm.Components.Odbc.SignatureFormat.mmSigFull
 				End With
 				moTrans(1) = txtSubject
 				moTrans(2) = txtDetails
@@ -304,7 +304,7 @@ Friend Class frmAMToDo
 					.Table = "todo_items"
 					.VarColumns = "priority, due_date, completed_date"
 					.Columns = "subject, description, completed_ind"
-					.Signature = Epm.Components.Odbc.SignatureFormat.sigAll
+					.Signature = Epm.Components.Odbc.SignatureFormat.mmSigFull
 				End With
 				moTrans(1) = txtSubject
 				moTrans(2) = txtDetails

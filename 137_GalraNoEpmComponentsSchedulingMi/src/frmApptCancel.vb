@@ -313,9 +313,9 @@ Partial Friend Class frmApptCancel
 					For liIndex = 1 To UBound(MorestsArray, 2)
 						With aTrans(liIndex).Procedure
 							.ProcedureName = "ng_update_slot_from_appt"
-							.AddParmVar("pi_practice_id", mcMisc.PracticeID, GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
-							.AddParmVar("pi_appt_id", Trim(MorestsArray(1, liIndex)), GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
-							.AddParmVar("pi_action", "FREE", GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
+							.AddParmVar("pi_practice_id", mcMisc.PracticeID, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+							.AddParmVar("pi_appt_id", Trim(MorestsArray(1, liIndex)), GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+							.AddParmVar("pi_action", "FREE", GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 						End With
 					Next
 					' After the loop, liIndex is one past the last procedure call. One update here
@@ -339,10 +339,10 @@ Partial Friend Class frmApptCancel
 							aTrans(liCount + liCountOfTransactions) = New GalraNo.Epm.Components.Odbc.MITAREXTransTSType
 							With aTrans(liCount + liCountOfTransactions).Procedure
 								.ProcedureName = "ng_update_slot_from_appt"
-								.AddParmVar("pi_practice_id", mcMisc.PracticeID, GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
+								.AddParmVar("pi_practice_id", mcMisc.PracticeID, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 								' Column 5 is the hidden appt_id written by MMLoadApptData.
-								.AddParmVar("pi_appt_id", mclstGrouped.TextMatrix(liIndex, 5), GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
-								.AddParmVar("pi_action", "FREE", GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
+								.AddParmVar("pi_appt_id", mclstGrouped.TextMatrix(liIndex, 5), GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+								.AddParmVar("pi_action", "FREE", GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 							End With
 
 							liCountOfTransactions = liCountOfTransactions + 1
@@ -405,9 +405,9 @@ Partial Friend Class frmApptCancel
 					For liIndex = 1 To UBound(MorestsArray, 2)
 						With aTrans(liIndex).Procedure
 							.ProcedureName = "ng_update_slot_from_appt"
-							.AddParmVar("pi_practice_id", mcMisc.PracticeID, GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
-							.AddParmVar("pi_appt_id", Trim(lsArrayTranses(1, liIndex)), GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
-							.AddParmVar("pi_action", "FREE", GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
+							.AddParmVar("pi_practice_id", mcMisc.PracticeID, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+							.AddParmVar("pi_appt_id", Trim(lsArrayTranses(1, liIndex)), GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+							.AddParmVar("pi_action", "FREE", GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 						End With
 					Next
 					For liCountOfTransactions = 1 To UBound(MorestsArray, 2)
@@ -429,9 +429,9 @@ Partial Friend Class frmApptCancel
 							aTrans(liCount + liCountOfTransactions) = New GalraNo.Epm.Components.Odbc.MITAREXTransTSType
 							With aTrans(liCount + liCountOfTransactions).Procedure
 								.ProcedureName = "ng_update_slot_from_appt"
-								.AddParmVar("pi_practice_id", mcMisc.PracticeID, GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
-								.AddParmVar("pi_appt_id", mclstNotGrouped.TextMatrix(liIndex, 5), GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
-								.AddParmVar("pi_action", "FREE", GalraNo.Epm.Components.Odbc.TransTypeFormat.DefaultForm)
+								.AddParmVar("pi_practice_id", mcMisc.PracticeID, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+								.AddParmVar("pi_appt_id", mclstNotGrouped.TextMatrix(liIndex, 5), GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+								.AddParmVar("pi_action", "FREE", GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 
 							End With
 							liCountOfTransactions = liCountOfTransactions + 1

@@ -81,7 +81,7 @@ Partial Class frmApptConfirm
         Me.lstGrouped.IsSizing = False
         Me.lstGrouped.Location = New System.Drawing.Point(8, 91)
         Me.lstGrouped.Name = "lstGrouped"
-        Me.lstGrouped.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.flexAlignLeftTop
+        Me.lstGrouped.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.LeftTop
         Me.lstGrouped.ScrollTips = False
         Me.lstGrouped.Size = New System.Drawing.Size(521, 99)
         Me.lstGrouped.TabIndex = 15
@@ -308,7 +308,7 @@ Partial Class frmApptConfirm
         Me.lstNotGrouped.IsSizing = False
         Me.lstNotGrouped.Location = New System.Drawing.Point(8, 214)
         Me.lstNotGrouped.Name = "lstNotGrouped"
-        Me.lstNotGrouped.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.flexAlignLeftTop
+        Me.lstNotGrouped.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.LeftTop
         Me.lstNotGrouped.ScrollTips = False
         Me.lstNotGrouped.Size = New System.Drawing.Size(521, 99)
         Me.lstNotGrouped.TabIndex = 17

@@ -379,10 +379,10 @@ Friend Class frmApptConfirm
             .Columns = "appt_date, event"
             .VarColumns = "appt_date, begintime, endtime"
             .Where = "where ap.practice_id = '" & SqlText(CStr(mcMisc.PracticeID)) & "' and e.practice_id = '" & SqlText(CStr(mcMisc.PracticeID)) & "' and appt_id = '" & SqlText(msApptID) & "' and e.event_id = ap.event_id "
-            .FormatCol(1) = TransTypeFormat.DateMMDDYYYY
-            .FormatCol(2) = TransTypeFormat.DateDayMonthDDYYYY
-            .VarFormat(2) = TransTypeFormat.TimeHHMMAMPM
-            .VarFormat(3) = TransTypeFormat.TimeHHMMAMPM
+            .FormatCol(1) = TransTypeFormat.mmFormatDate
+            .FormatCol(2) = TransTypeFormat.mmFormatDate
+            .VarFormat(2) = TransTypeFormat.mmFormatTimeChar4
+            .VarFormat(3) = TransTypeFormat.mmFormatTimeChar4
         End With
 
         moTrans(1) = lblDate
@@ -410,8 +410,8 @@ Friend Class frmApptConfirm
                     & "' and a.appt_id <> '" & SqlText(msApptID) _
                     & "' and (a.resched_ind IS NULL or a.resched_ind <> 'Y') and (a.cancel_ind IS NULL or a.cancel_ind <> 'Y') and a.confirm_ind = 'N' "
                 .OrderBy = "order by a.appt_date"
-                .FormatCol(1) = TransTypeFormat.DateMonthDDYYYY
-                .FormatCol(2) = TransTypeFormat.TimeHHMMAMPM
+                .FormatCol(1) = TransTypeFormat.mmFormatDate
+                .FormatCol(2) = TransTypeFormat.mmFormatTimeChar4
             End With
             iResponse = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, masSQLData, miNumCols, mlNumRows, vbNullString))
             If mlNumRows > 0 Then
@@ -467,8 +467,8 @@ Friend Class frmApptConfirm
                 End If
 
                 .OrderBy = "order by a.appt_date, a.begintime"
-                .FormatCol(1) = TransTypeFormat.DateMonthDDYYYY
-                .FormatCol(2) = TransTypeFormat.TimeHHMMAMPM
+                .FormatCol(1) = TransTypeFormat.mmFormatDate
+                .FormatCol(2) = TransTypeFormat.mmFormatTimeChar4
             End With
 
             iResponse = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, masSQLData, miNumCols, mlNumRows, vbNullString))
@@ -542,7 +542,7 @@ Friend Class frmApptConfirm
         ' ActionTaken stays False unless OK completes a confirmation.
         mbResult = False
 
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.StatusMSGCLEAR, vbNullString)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, vbNullString)
 
 
         Cursor.Current = Cursors.Default

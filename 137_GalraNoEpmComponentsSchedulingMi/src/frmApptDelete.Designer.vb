@@ -91,7 +91,7 @@ Partial Class frmApptDelete
         Me.lstGrouped.IgnoreSearchEvents = False
         Me.lstGrouped.Location = New System.Drawing.Point(8, 187)
         Me.lstGrouped.Name = "lstGrouped"
-        Me.lstGrouped.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Align_Line
+        Me.lstGrouped.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstGrouped.Size = New System.Drawing.Size(319, 56)
         Me.lstGrouped.TabIndex = 18
         Me.lstGrouped.TabStop = False
@@ -103,7 +103,7 @@ Partial Class frmApptDelete
         Me.lstResource.IgnoreSearchEvents = False
         Me.lstResource.Location = New System.Drawing.Point(167, 22)
         Me.lstResource.Name = "lstResource"
-        Me.lstResource.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Align_Line
+        Me.lstResource.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstResource.Size = New System.Drawing.Size(159, 56)
         Me.lstResource.TabIndex = 19
         Me.lstResource.TabStop = False
@@ -115,7 +115,7 @@ Partial Class frmApptDelete
         Me.lstChains.IgnoreSearchEvents = False
         Me.lstChains.Location = New System.Drawing.Point(167, 103)
         Me.lstChains.Name = "lstChains"
-        Me.lstChains.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Align_Line
+        Me.lstChains.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstChains.Size = New System.Drawing.Size(159, 56)
         Me.lstChains.TabIndex = 20
         Me.lstChains.TabStop = False
@@ -127,7 +127,7 @@ Partial Class frmApptDelete
         Me.lstRecurring.IgnoreSearchEvents = False
         Me.lstRecurring.Location = New System.Drawing.Point(8, 103)
         Me.lstRecurring.Name = "lstRecurring"
-        Me.lstRecurring.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Align_Line
+        Me.lstRecurring.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstRecurring.Size = New System.Drawing.Size(153, 56)
         Me.lstRecurring.TabIndex = 21
         Me.lstRecurring.TabStop = False

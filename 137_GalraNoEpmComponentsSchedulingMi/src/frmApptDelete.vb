@@ -19,7 +19,7 @@ Imports GalraNo.Epm.Components.Images
 #End Region
 
 Friend Class frmApptDelete
-       Inherits Epm.Base.TALBETRABaseForm
+       Inherits Epm.Base.NGEPMBaseForm
 
 #Region " Interfaces Region "
 
@@ -87,7 +87,7 @@ Friend Class frmApptDelete
 
                .RecalcHorizontalExtent()
                .AutoRespond = False
-               .ColHeaderAppearance = ListBoxHeaderAppearance.Flat
+               .ColHeaderAppearance = ListBoxHeaderAppearance.No3D
            End With
 
            mclstResource = lstResource
@@ -103,7 +103,7 @@ Friend Class frmApptDelete
 
                .RecalcHorizontalExtent()
                .AutoRespond = False
-               .ColHeaderAppearance = ListBoxHeaderAppearance.Flat
+               .ColHeaderAppearance = ListBoxHeaderAppearance.No3D
            End With
 
            mclstChains = lstChains
@@ -118,7 +118,7 @@ Friend Class frmApptDelete
 
                .RecalcHorizontalExtent()
                .AutoRespond = False
-               .ColHeaderAppearance = ListBoxHeaderAppearance.Flat
+               .ColHeaderAppearance = ListBoxHeaderAppearance.No3D
            End With
 
            mclstGrouped = lstGrouped
@@ -151,10 +151,10 @@ Friend Class frmApptDelete
 
            lcLicense = New ZENREROLicense(mcMisc, mcODBC)
 
-           MITAREXImages.SetupCommandButton(cmdOK, MITAREXImages.imCheck)
-           MITAREXImages.SetupCommandButton(cmdCancel, MITAREXImages.imX)
+           MITAREXImages.SetupCommandButton(cmdOK, "OK")
+           MITAREXImages.SetupCommandButton(cmdCancel, "CANCEL")
 
-           mbEMRLicensed = lcLicense.ValidateLicense(Product.EMR)
+           mbEMRLicensed = lcLicense.ValidateLicense(Product.ngEMR)
 
            lcLicense = Nothing
 
@@ -405,9 +405,9 @@ Friend Class frmApptDelete
                        lAppt = adRPC(1).Procedure
                        With lAppt
                            .ProcedureName = "ng_update_slot_from_appt"
-                           .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.ftString)
-                           .AddParmVar("pi_appt_id", msApptID, TransTypeFormat.ftString)
-                           .AddParmVar("pi_action", "FREE", TransTypeFormat.ftString)
+                           .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.mmFormatText)
+                           .AddParmVar("pi_appt_id", msApptID, TransTypeFormat.mmFormatText)
+                           .AddParmVar("pi_action", "FREE", TransTypeFormat.mmFormatText)
                        End With
                        adRPC(2).Sql = "update appointments set delete_ind = 'Y' where practice_id = '" & mcMisc.PracticeID & "' and appt_id = '" & msApptID & "'"
                        adRPC(3).Sql = "update appointment_members set delete_ind = 'Y' where practice_id = '" & mcMisc.PracticeID & "' and appt_id = '" & msApptID & "'"
@@ -415,9 +415,9 @@ Friend Class frmApptDelete
                        lAppt = adRPC(1).Procedure
                        With lAppt
                            .ProcedureName = "ng_update_slot_from_appt"
-                           .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.ftString)
-                           .AddParmVar("pi_appt_id", msApptID, TransTypeFormat.ftString)
-                           .AddParmVar("pi_action", "FREE", TransTypeFormat.ftString)
+                           .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.mmFormatText)
+                           .AddParmVar("pi_appt_id", msApptID, TransTypeFormat.mmFormatText)
+                           .AddParmVar("pi_action", "FREE", TransTypeFormat.mmFormatText)
                        End With
                        adRPC(2).Sql = "update appointment_members " & _
                                        "set delete_ind = 'Y' where practice_id = '" & mcMisc.PracticeID & "' " & _
@@ -432,9 +432,9 @@ Friend Class frmApptDelete
                            lAppt = adRPC(iCount + iOffset).Procedure
                            With lAppt
                                .ProcedureName = "ng_update_slot_from_appt"
-                               .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.ftString)
-                               .AddParmVar("pi_appt_id", Trim(sASQL(1, iCount)), TransTypeFormat.ftString)
-                               .AddParmVar("pi_action", "FREE", TransTypeFormat.ftString)
+                               .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.mmFormatText)
+                               .AddParmVar("pi_appt_id", Trim(sASQL(1, iCount)), TransTypeFormat.mmFormatText)
+                               .AddParmVar("pi_action", "FREE", TransTypeFormat.mmFormatText)
                            End With
                            iOffset = iOffset + 1
                            With adRPC(iCount + iOffset)
@@ -462,9 +462,9 @@ Friend Class frmApptDelete
                            lAppt = adRPC(iCount + iOffset).Procedure
                            With lAppt
                                .ProcedureName = "ng_update_slot_from_appt"
-                               .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.ftString)
-                               .AddParmVar("pi_appt_id", Trim(sBSQL(1, iCount)), TransTypeFormat.ftString)
-                               .AddParmVar("pi_action", "FREE", TransTypeFormat.ftString)
+                               .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.mmFormatText)
+                               .AddParmVar("pi_appt_id", Trim(sBSQL(1, iCount)), TransTypeFormat.mmFormatText)
+                               .AddParmVar("pi_action", "FREE", TransTypeFormat.mmFormatText)
                            End With
                            iOffset = iOffset + 1
                            With adRPC(iCount + iOffset)
@@ -490,9 +490,9 @@ Friend Class frmApptDelete
                            .Table = "appointments"
                            .VarColumns = "appt_chain_id"
                            .Where = "where practice_id = '" & mcMisc.PracticeID & "' and " & "appt_chain_id = '" & msChainID & "'"
-                           .Signature = SignatureFormat.AddUsrUpdDtm
+                           .Signature = SignatureFormat.mmSigFull
                            .Vars(1) = vbNullString
-                           .VarFormat(1) = TransTypeFormat.ftEncrypt
+                           .VarFormat(1) = TransTypeFormat.mmFormatDecrypt
                        End With
 
                        iMsg = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
@@ -504,9 +504,9 @@ Friend Class frmApptDelete
                            lAppt = adRPC(iCount + iOffset).Procedure
                            With lAppt
                                .ProcedureName = "ng_update_slot_from_appt"
-                               .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.ftString)
-                               .AddParmVar("pi_appt_id", Trim(sCSQL(1, iCount)), TransTypeFormat.ftString)
-                               .AddParmVar("pi_action", "FREE", TransTypeFormat.ftString)
+                               .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.mmFormatText)
+                               .AddParmVar("pi_appt_id", Trim(sCSQL(1, iCount)), TransTypeFormat.mmFormatText)
+                               .AddParmVar("pi_action", "FREE", TransTypeFormat.mmFormatText)
                            End With
                            iOffset = iOffset + 1
                            With adRPC(iCount + iOffset)
@@ -530,9 +530,9 @@ Friend Class frmApptDelete
                                lAppt = adRPC(iLoop + iOffset).Procedure
                                With lAppt
                                    .ProcedureName = "ng_update_slot_from_appt"
-                                   .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.ftString)
-                                   .AddParmVar("pi_appt_id", mclstGrouped.TextMatrix(iLoop, 3), TransTypeFormat.ftString)
-                                   .AddParmVar("pi_action", "FREE", TransTypeFormat.ftString)
+                                   .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.mmFormatText)
+                                   .AddParmVar("pi_appt_id", mclstGrouped.TextMatrix(iLoop, 3), TransTypeFormat.mmFormatText)
+                                   .AddParmVar("pi_action", "FREE", TransTypeFormat.mmFormatText)
                                End With
                                iOffset = iOffset + 1
                                With adRPC(iSQLCount + iOffset)
@@ -586,10 +586,10 @@ Friend Class frmApptDelete
                            "and appt_id = '" & msApptID & "' " & _
                            "and e.event_id = ap.event_id "
 
-               .FormatCol(1) = TransTypeFormat.ftLongDate
-               .FormatCol(2) = TransTypeFormat.ftString
-               .VarFormat(4) = TransTypeFormat.ftTime
-               .VarFormat(5) = TransTypeFormat.ftTime
+               .FormatCol(1) = TransTypeFormat.mmFormatDate
+               .FormatCol(2) = TransTypeFormat.mmFormatText
+               .VarFormat(4) = TransTypeFormat.mmFormatTimeChar4
+               .VarFormat(5) = TransTypeFormat.mmFormatTimeChar4
            End With
 
            moTrans(1) = lblDate
@@ -643,7 +643,7 @@ Friend Class frmApptDelete
                                "and appt_date >= '" & msApptDate & "' " & _
                                "and (delete_ind IS NULL or delete_ind <> 'Y')"
                    .OrderBy = "order by appt_date"
-                   .FormatCol(1) = TransTypeFormat.ftShortDate
+                   .FormatCol(1) = TransTypeFormat.mmFormatDate
                End With
 
                iReturn = mcMisc.Process(mcODBC.DBTransMulti(lstRecurring, mcTrans, miNumCols, mlNumRows))
@@ -667,8 +667,8 @@ Friend Class frmApptDelete
                    End If
 
                    .OrderBy = "order by a.appt_date"
-                   .FormatCol(1) = TransTypeFormat.ftShortDate
-                   .FormatCol(2) = TransTypeFormat.ftTime
+                   .FormatCol(1) = TransTypeFormat.mmFormatDate
+                   .FormatCol(2) = TransTypeFormat.mmFormatTimeChar4
                End With
 
                iReturn = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, masSQLData, miNumCols, mlNumRows))
@@ -756,7 +756,7 @@ Friend Class frmApptDelete
 
            mbResult = False
 
-           mcPlaybook.MMStatusMsg(StatusMsgCalls.NoAction)
+           mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady)
 
            Cursor.Current = Cursors.Default
 
@@ -791,13 +791,13 @@ Friend Class frmApptDelete
            Select Case ColNum
                Case 0  'Checkbox Column
 
-                   If (CBool(AreaType = ListBoxArea.Header) And Button = 1) Then
+                   If (CBool(AreaType = ListBoxAreaType.constColumn) And Button = 1) Then
                        'toggle all
                        mclstGrouped.ColumnChecked = Not mclstGrouped.ColumnChecked
                        Exit Sub
                    End If
 
-                   If (CBool(AreaType = ListBoxArea.Cell) And Button = 1) Then
+                   If (CBool(AreaType = ListBoxAreaType.constText) And Button = 1) Then
                        'toggle each to opposite of header setting
                        mclstGrouped.Checked(Index) = Not mclstGrouped.Checked(Index)
                    End If

@@ -30,7 +30,7 @@
         Me.cmdClose = New System.Windows.Forms.Button
         Me.imgForm = New System.Windows.Forms.PictureBox
         Me.linHelpNote = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
-        Me.pnlHelpNote = New GalraNo.Epm.Components.UI.NGEPMHelp
+        Me.pnlHelpNote = New GalraNo.Epm.Components.UI.TALBETRAHelp
         CType(Me.lstApptHistory, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.imgForm, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.linHelpNote, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -43,7 +43,7 @@
         Me.lstApptHistory.IgnoreSearchEvents = False
         Me.lstApptHistory.Location = New System.Drawing.Point(8, 8)
         Me.lstApptHistory.Name = "lstApptHistory"
-        Me.lstApptHistory.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.LB_LEFT
+        Me.lstApptHistory.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstApptHistory.Size = New System.Drawing.Size(716, 266)
         Me.lstApptHistory.TabIndex = 1
         '
@@ -74,7 +74,7 @@
         '
         Me.pnlHelpNote.HelpText = Nothing
         Me.pnlHelpNote.Location = New System.Drawing.Point(10, 282)
-        Me.pnlHelpNote.Mode = GalraNo.Epm.Components.UI.NGEPMHelp.Modes.Info
+        Me.pnlHelpNote.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.HelpMode.ngTitleDisabled
         Me.pnlHelpNote.Name = "pnlHelpNote"
         Me.pnlHelpNote.Size = New System.Drawing.Size(458, 80)
         Me.pnlHelpNote.TabIndex = 4
@@ -106,6 +106,6 @@
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents pnlHelpNote As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents pnlHelpNote As GalraNo.Epm.Components.UI.TALBETRAHelp
 #End Region
 End Class

@@ -57,8 +57,8 @@ Partial Class frmApptHistory
 		MMSetupListBox()
         MMLoadApptHistory()
         MMCheckForDifference()
-		mcPlaybook.MMStatusMsg(StatusMsgCalls.INFO, vbNullString)
-	    pnlHelpNote.Mode = NGEPMHelp.Modes.Help
+		mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, vbNullString)
+	    pnlHelpNote.Mode = TALBETRAHelp.HelpMode.ngTitleEnabled
         pnlHelpNote.HelpText = "All instances of rescheduling this appointment are displayed above.  The top-most item in the list is the most current version of the appointment.  Appt Date/Time, Rendering Physician, Resource, Event, and Location are evaluated for changes.  Highlighted values indicate what part of the appointment changed."
 	    pnlHelpNote.Go()
 		Cursor.Current = Cursors.Default
@@ -105,7 +105,7 @@ Partial Class frmApptHistory
 			.SetHeader()
 			.RecalcHorizontalExtent()
 			.AutoRespond = False
-			.TreeLineStyle = ListboxTreeLineStyle.LTLSolid
+			.TreeLineStyle = ListboxTreeLineStyle.treeShown
             ' Keyed by the form Name, the same key SaveColumnOrder uses when closing.
             .CustomReorderColumns(Name)
 		End With
@@ -165,10 +165,10 @@ Partial Class frmApptHistory
 
             .Where = "WHERE a.appt_id='" & Replace(msApptID, "'", "''") & "' AND a.practice_id='" & Replace(mcMisc.PracticeID, "'", "''") & "' "
 
-			.FormatCol(1) = TransTypeFormat.FDATE
-			.FormatCol(2) = TransTypeFormat.FTIME
-			.FormatCol(10) = TransTypeFormat.FFTimeStampToSec
-			.FormatCol(11) = TransTypeFormat.FFTimeStampToSec
+			.FormatCol(1) = TransTypeFormat.mmFormatDate
+			.FormatCol(2) = TransTypeFormat.mmFormatTimeChar4
+			.FormatCol(10) = TransTypeFormat.mmFormatDateTimeDateTimeSS
+			.FormatCol(11) = TransTypeFormat.mmFormatDateTimeDateTimeSS
 		End With
 
         i = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, alTranT, miNumCols, mlNumRows, Nothing))
@@ -259,10 +259,10 @@ Partial Class frmApptHistory
                 .Where = "WHERE (a.orig_appt_id='" & Replace(sOrigApptID, "'", "''") & "' OR a.appt_id ='" & Replace(sOrigApptID, "'", "''") & "') AND a.practice_id='" & Replace(mcMisc.PracticeID, "'", "''") & "' AND a.appt_id != '" & Replace(msApptID, "'", "''") & "' "
 				' Newest first, so the list runs from the current version back to the original.
 				.OrderBy = "ORDER BY a.modify_timestamp DESC "
-                .FormatCol(1) = TransTypeFormat.FDATE
-                .FormatCol(2) = TransTypeFormat.FTIME
-                .FormatCol(9) = TransTypeFormat.FFTimeStampToSec
-                .FormatCol(10) = TransTypeFormat.FFTimeStampToSec
+                .FormatCol(1) = TransTypeFormat.mmFormatDate
+                .FormatCol(2) = TransTypeFormat.mmFormatTimeChar4
+                .FormatCol(9) = TransTypeFormat.mmFormatDateTimeDateTimeSS
+                .FormatCol(10) = TransTypeFormat.mmFormatDateTimeDateTimeSS
 			End With
 
 			i = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, alTranT, miNumCols, mlNumRows, Nothing))

@@ -357,7 +357,7 @@ Partial Friend Class frmApptLink
                     .Checked(siListIndex) = False
                 End If
             Next siListIndex
-            .SortDependents(-1, 2, ListBoxSort.Ascending, False, "")
+            .SortDependents(-1, 2, ListBoxSort.sortAscending, False, "")
             .BulkUpdate = False
             .RecalcHorizontalExtent()
         End With
@@ -456,7 +456,7 @@ Partial Friend Class frmApptLink
             sbMisc = Nothing
 
             ' Tells the scheduling workspace that links changed.
-            Call mcPlaybook.MMPostMessage(PlayBook.QBCalls.mmAddApptLink, Nothing)
+            Call mcPlaybook.MMPostMessage(PlayBook.QBCalls.mmWRRefreshScheduler, Nothing)
 
             Me.Close()
         End If
@@ -486,7 +486,7 @@ Partial Friend Class frmApptLink
         MMSetupListBoxes()              ' Setup Listboxes and column parameters "Save Setup which allows for default listbox constants 
 
         MMPopulateControls()
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmReady, Nothing)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
 

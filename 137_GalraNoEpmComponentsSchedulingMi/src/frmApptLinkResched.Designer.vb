@@ -61,7 +61,7 @@ Partial Class frmApptLinkResched
         Me.lstLinked.IgnoreSearchEvents = False
         Me.lstLinked.Location = New System.Drawing.Point(8, 200)
         Me.lstLinked.Name = "lstLinked"
-        Me.lstLinked.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.cellLeftJustified
+        Me.lstLinked.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstLinked.Size = New System.Drawing.Size(319, 90)
         Me.lstLinked.TabIndex = 10
         Me.lstLinked.TabStop = False
@@ -73,7 +73,7 @@ Partial Class frmApptLinkResched
         Me.lstChained.IgnoreSearchEvents = False
         Me.lstChained.Location = New System.Drawing.Point(8, 83)
         Me.lstChained.Name = "lstChained"
-        Me.lstChained.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.cellLeftJustified
+        Me.lstChained.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstChained.Size = New System.Drawing.Size(319, 90)
         Me.lstChained.TabIndex = 0
         Me.lstChained.TabStop = False

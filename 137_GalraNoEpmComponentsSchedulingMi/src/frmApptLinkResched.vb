@@ -174,10 +174,10 @@ Friend Class frmApptLinkResched
             .VarColumns = "appt_date, begintime, endtime"
             .Where = "where ap.practice_id = '" & SqlText(mcMisc.PracticeID) & "' and e.practice_id = '" & SqlText(mcMisc.PracticeID) & "' and appt_id = '" & SqlText(msApptID) & "' and e.event_id = ap.event_id "
 
-            .FormatCol(1) = TransTypeFormat.FormatDateShortYear
-            .FormatCol(2) = TransTypeFormat.FormatTime
-            .VarFormat(2) = TransTypeFormat.FormatTimeMilitary
-            .VarFormat(3) = TransTypeFormat.FormatTimeMilitary
+            .FormatCol(1) = TransTypeFormat.mmFormatDate
+            .FormatCol(2) = TransTypeFormat.mmFormatTimeChar4
+            .VarFormat(2) = TransTypeFormat.mmFormatText
+            .VarFormat(3) = TransTypeFormat.mmFormatText
         End With
         
 		' Slots 1 and 2 line up with appt_date and event in Columns. Slot 0 is not set.
@@ -205,8 +205,8 @@ Friend Class frmApptLinkResched
                 .Where = "where a.practice_id = '" & SqlText(mcMisc.PracticeID) & "' and a.appt_chain_id = '" & SqlText(msApptChainID) & "' and e.event_id = a.event_id  and a.appt_id <> '" & SqlText(msApptID) & "' and (a.resched_ind IS NULL or a.resched_ind <> 'Y')  and (a.cancel_ind IS NULL or a.cancel_ind <> 'Y')  and (a.delete_ind IS NULL or a.delete_ind <> 'Y') "
                 .OrderBy = "order by a.appt_date, a.begintime"
                                 
-                .FormatCol(1) = TransTypeFormat.FormatDateShort
-                .FormatCol(2) = TransTypeFormat.FormatTimeMilitary
+                .FormatCol(1) = TransTypeFormat.mmFormatDate
+                .FormatCol(2) = TransTypeFormat.mmFormatText
             End With
             
             iRetval = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, masSQLData, miNumCols, mlNumRows, Nothing))
@@ -249,8 +249,8 @@ Friend Class frmApptLinkResched
 
                 .OrderBy = "order by a.appt_date, a.begintime"
 
-                .FormatCol(1) = TransTypeFormat.FormatDateShort
-                .FormatCol(2) = TransTypeFormat.FormatTimeMilitary
+                .FormatCol(1) = TransTypeFormat.mmFormatDate
+                .FormatCol(2) = TransTypeFormat.mmFormatText
             End With
         
             ' This load reuses masSQLData, miNumCols and mlNumRows, overwriting the chain results.
@@ -310,7 +310,7 @@ Friend Class frmApptLinkResched
 		' the form.
 		mbResult = False
 		
-		retval = mcMisc.Process(mcPlaybook.MMStatusMsg(StatusMsgCalls.Clear, vbNullString))
+		mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, vbNullString)
 		
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 		

@@ -172,6 +172,10 @@ Public Enum Product
     GalraNoFamilyHealthMaintenance
     GalraNoFamilyHealthMobile
     GalraNoFamilyHealthDx
+    ' The ambulatory product that appointment confirmation checks (137 SchedulingMisc).
+    AMB
+    ' The product the Rosetta management console (190) logs in to.
+    NGEnterprise
 End Enum
 
 Public Enum LimitType

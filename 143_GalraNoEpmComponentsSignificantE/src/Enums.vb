@@ -245,6 +245,10 @@ Public Enum EventIDConstants
 	DemographicChanged = mmEMPIUpdatedDemo
 	SigIDExternaMpiCErtClrd = mmEMPIUpdatedDemo
 	
+	' Another version's names (178 PaymentProcessing) for the card sale, void and credit events.
+	etElecTransactionSale = mmCCSaleProcessed
+	etElecTransactionVoid = mmCCVoidProcessed
+	etElecTransactionCredit = mmCCCreditProcessed
 End Enum
 
 
@@ -279,4 +283,18 @@ Public Enum SourceIDConstants
 	' Another version's name (005 ExternalMpi).
 	PersonID = mmSourcePersonID
 
+	' Another version's names (178 PaymentProcessing): the first and second source slots.
+	etSourceID1 = 1
+	etSourceID2 = 2
+End Enum
+
+''' <summary>
+''' Source kind of a payment as the business model numbers it (113 TransactionSourceTypeConstants);
+''' 178 PaymentProcessing compares a transaction's SourceType with it.
+''' </summary>
+Public Enum SourceTypeConstants
+	etAccount = 1
+	etBudget = 2
+	etInvoice = 3
+	etEncounter = 4
 End Enum

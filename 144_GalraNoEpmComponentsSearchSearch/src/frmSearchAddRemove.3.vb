@@ -315,7 +315,7 @@ Partial Friend Class frmSearchAddRemove
                                         ' picture is set on mclstMembers, so both must refer to
                                         ' the same list.
                                         mclstMembers.CellPicture(lstMembers.ListCount - 1, 4, Nothing) = imgCheck
-                                        mclstMembers.CellPictureAlign(lstMembers.ListCount - 1, 4, Nothing) = PictureHAlignments.ngSquareHCenter
+                                        mclstMembers.CellPictureAlign(lstMembers.ListCount - 1, 4, Nothing) = PictureHAlignments.Center
                                     Else
                                         mclstMembers.CellPicture(lstMembers.ListCount - 1, 4, Nothing) = Nothing
                                     End If
@@ -324,10 +324,10 @@ Partial Friend Class frmSearchAddRemove
 
                             If meMode = AddRemoveSearchMode.ngCPT4Category Or meMode = AddRemoveSearchMode.ngModifier Or meMode = AddRemoveSearchMode.ngCaseCategory Then
                                 mclstMembers.CellPicture(lstMembers.ListCount - 1, 4, Nothing) = imgCheck
-                                mclstMembers.CellPictureAlign(lstMembers.ListCount - 1, 4, Nothing) = PictureHAlignments.ngSquareHCenter
+                                mclstMembers.CellPictureAlign(lstMembers.ListCount - 1, 4, Nothing) = PictureHAlignments.Center
                             ElseIf meMode = AddRemoveSearchMode.ngICD9Category Then
                                 mclstMembers.CellPicture(lstMembers.ListCount - 1, 5, Nothing) = imgCheck
-                                mclstMembers.CellPictureAlign(lstMembers.ListCount - 1, 5, Nothing) = PictureHAlignments.ngSquareHCenter
+                                mclstMembers.CellPictureAlign(lstMembers.ListCount - 1, 5, Nothing) = PictureHAlignments.Center
                             End If
 
                             lstAvailable.RemoveItem(iCtr, Nothing, False)
@@ -492,16 +492,16 @@ Partial Friend Class frmSearchAddRemove
 
             If meMode = AddRemoveSearchMode.ngServiceItemsForLib Then
                 'This should sort in the order of Yes's , No's , then Remaining
-                lstTemp.SortDependents(-1, 0)
+                lstTemp.SortDependents(-1, 0, ListBoxSort.sortAscending)
             ElseIf meMode = AddRemoveSearchMode.ngPayers Then
                 ' Payers are sorted by column 2. The other modes, apart from those listed next,
                 ' sort by the last column.
-                mclstPass.SortDependents(-1, 2)
+                mclstPass.SortDependents(-1, 2, ListBoxSort.sortAscending)
             ElseIf meMode = AddRemoveSearchMode.ngAutoFlowItems OrElse meMode = AddRemoveSearchMode.ngLabTestFavorites OrElse meMode = AddRemoveSearchMode.ngLabAOEQuestions OrElse meMode = AddRemoveSearchMode.ngLabComponents OrElse meMode = AddRemoveSearchMode.ngRaceOrderSelection Then
                 'AddRemoveSearchMode.ngLabTestFavorites already sorted
             Else
                 'For the others Sort Name field
-                mclstPass.SortDependents(-1, mclstPass.Columns - 1)
+                mclstPass.SortDependents(-1, mclstPass.Columns - 1, ListBoxSort.sortAscending)
             End If
 
             lstTemp = Nothing

@@ -130,7 +130,7 @@ Partial Friend Class frmSearchAddRemove
                         ' Every row is re-centered, not only the new one, so the column alignment
                         ' stays uniform.
                         For iInx = 0 To lstAvailable.ListCount - 1
-                            lstAvailable.CellPictureAlign(iInx, iColEHRIndex, Nothing) = PictureHAlignments.ngePICTURE_H_ALIGN_CENTER
+                            lstAvailable.CellPictureAlign(iInx, iColEHRIndex, Nothing) = PictureHAlignments.Center
                         Next
                     End If
                 End If
@@ -159,7 +159,7 @@ Partial Friend Class frmSearchAddRemove
                 For iIndex = 0 To lstAvailable.ListCount - 1
                     ' In all-locations mode, column 4 alignment is reset on all available rows
                     ' after a move.
-                    lstAvailable.CellPictureAlign(iIndex, 4, Nothing) = PictureHAlignments.ngePICTURE_H_ALIGN_CENTER
+                    lstAvailable.CellPictureAlign(iIndex, 4, Nothing) = PictureHAlignments.Center
                 Next
             End If
             SelectNextItem(lstMembers, lnextIndex)
@@ -191,7 +191,7 @@ Partial Friend Class frmSearchAddRemove
 
         Cursor.Current = Cursors.Default
 
-        Call mcPlaybook.MMStatusMsg(StatusMsgCalls.ngeSTATUSMSG_CLEAR, Nothing)
+        Call mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, Nothing)
 
     End Sub
 
@@ -235,7 +235,7 @@ Partial Friend Class frmSearchAddRemove
 
     Private Sub lstAvailable_DragStarting(ByVal Button As Short, ByVal Shift As Short) Handles lstAvailable.DragStarting
 
-        Call lstAvailable.Drag(DragActions.ngeACTION_AUTOMATIC)
+        Call lstAvailable.Drag(1)
 
     End Sub
 

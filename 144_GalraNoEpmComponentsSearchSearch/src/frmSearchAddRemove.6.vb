@@ -476,7 +476,7 @@ Partial Friend Class frmSearchAddRemove
 					.TransSelectDistinct = True
 					.TransColumns = "diagnosis_code_id, d.delete_ind, diagnosis_code_id, d.description, i.icd_type, 'Y'"
 					' The diagnosis library comes from the practice preference DX_ICD_LIBRARY_ID.
-					.TransWhereBase = "where d.diagnosis_code_lib_id = l.library_id and l.library_type = 'DG' and d.diagnosis_code_lib_id = '" & mcODBC.GetPracticePref(PreferenceKeyID.DX_ICD_LIBRARY_ID, False) & "'AND d.icd9cm_code_id = i.icd9cm_code_Id"
+					.TransWhereBase = "where d.diagnosis_code_lib_id = l.library_id and l.library_type = 'DG' and d.diagnosis_code_lib_id = '" & mcODBC.GetPracticePref(PreferenceKeyID.mmDiagnosisCodeLibID, False) & "'AND d.icd9cm_code_id = i.icd9cm_code_Id"
 					' The ICD type filter is added only when an item is selected in cboIcdType.
 					' With no selection, every type in the practice's diagnosis library is shown.
 					If cboIcdType.SelectedIndex >= 0 Then
@@ -1406,7 +1406,7 @@ Partial Friend Class frmSearchAddRemove
 					.TransColumns = " casemgt_case_id, case_num, case_desc "
 					' A preference decides whether cases are scoped to the enterprise or to the
 					' practice.
-					If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.CASE_MGT_ENTERPRISE_LEVEL, False) Then
+					If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntCaseManagement, False) Then
 						.TransWhereBase = " WHERE pc.enterprise_id = " & mcMisc.EnterpriseID
 					Else
 						.TransWhereBase = " WHERE pc.practice_id = " & mcMisc.PracticeID

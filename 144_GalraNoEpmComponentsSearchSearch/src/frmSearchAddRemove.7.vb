@@ -177,27 +177,27 @@ Partial Friend Class frmSearchAddRemove
             optByType.Checked = False
             ' The practice-related option appears only when the CurrentPracticeSearch
             ' enterprise preference is on. Otherwise it is hidden and left unchecked.
-            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.CurrentPracticeSearch, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
+            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntPracticeProvidersInd, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
         ElseIf meMode = AddRemoveSearchMode.ngRptRendering Then
             optListAll.Checked = True
             optByType.Text = "Rendering"
             optByType.Checked = False
-            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.CurrentPracticeSearch, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
+            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntPracticeProvidersInd, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
         ElseIf meMode = AddRemoveSearchMode.ngRptPrimaryPhys Then
             optListAll.Checked = False
             optByType.Text = "Primary Care"
             optByType.Checked = True
-            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.CurrentPracticeSearch, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
+            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntPracticeProvidersInd, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
         ElseIf meMode = AddRemoveSearchMode.ngRptReferPhys Then
             optListAll.Checked = False
             optByType.Text = "Referring"
             optByType.Checked = True
-            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.CurrentPracticeSearch, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
+            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntPracticeProvidersInd, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
         ElseIf meMode = AddRemoveSearchMode.ngRptSupervisingPhys Then
             optListAll.Checked = False
             optByType.Text = "Supervising"
             optByType.Checked = True
-            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.CurrentPracticeSearch, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
+            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntPracticeProvidersInd, False) Then optPracticeRelated.Checked = False Else optPracticeRelated.Visible = False 'MM-10047 Set focus on radiobutton option search is not searching list
         ElseIf meMode = AddRemoveSearchMode.ngRptPayers Then
             optListAll.Text = "All Payers"
             optListAll.Checked = True
@@ -206,7 +206,7 @@ Partial Friend Class frmSearchAddRemove
             ' When the payer preference is off, only "All Payers" would remain, so the whole
             ' panel is hidden. When it is on, the practice option moves into the slot of the
             ' hidden by-type option.
-            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.CurrentPayerSearch, False) Then
+            If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntPracticePayersInd, False) Then
                 optPracticeRelated.Left = optByType.Left
                 optPracticeRelated.Checked = False
             Else
@@ -458,7 +458,7 @@ Partial Friend Class frmSearchAddRemove
 
         'Initialize the member list columns
         mclstMembers.Columns = mcSearch.Columns
-        mclstMembers.ColHeaderAppearance = ListBoxHeaderAppearance.Custom
+        mclstMembers.ColHeaderAppearance = ListBoxHeaderAppearance.headerButton
         lstMembers.MultiSelect = True
 
         'Sets the column data
@@ -496,7 +496,7 @@ Partial Friend Class frmSearchAddRemove
                             If UCase(mclstMembers.TextMatrix(liItemIndex, 3, Nothing)) = "Y" Then
                                 lstMembers.CellPicture(lstMembers.ListCount - 1, 4, Nothing) = imgCheck
                                 lstMembers.CellText(lstMembers.ListCount - 1, 4) = Nothing
-                                lstMembers.CellPictureAlign(lstMembers.ListCount - 1, 4, Nothing) = PictureHAlignments.HCenter
+                                lstMembers.CellPictureAlign(lstMembers.ListCount - 1, 4, Nothing) = PictureHAlignments.Center
                             Else
                                 lstMembers.CellPicture(lstMembers.ListCount - 1, 4, Nothing) = Nothing
                             End If
@@ -507,7 +507,7 @@ Partial Friend Class frmSearchAddRemove
                         If Not (TypeOf .CellPicture(liItemIndex, 4, Nothing) Is MITAREXListBox.MITAREXNullImage) Then
                             lstMembers.CellPicture(lstMembers.ListCount - 1, 4, Nothing) = imgCheck
                             lstMembers.CellText(lstMembers.ListCount - 1, 4) = Nothing
-                            lstMembers.CellPictureAlign(lstMembers.ListCount - 1, 4, Nothing) = PictureHAlignments.HCenter
+                            lstMembers.CellPictureAlign(lstMembers.ListCount - 1, 4, Nothing) = PictureHAlignments.Center
                         Else
                             lstMembers.CellPicture(lstMembers.ListCount - 1, 4, Nothing) = Nothing
                         End If
@@ -515,7 +515,7 @@ Partial Friend Class frmSearchAddRemove
                         If Not (TypeOf .CellPicture(liItemIndex, 5, Nothing) Is MITAREXListBox.MITAREXNullImage) Then
                             lstMembers.CellPicture(lstMembers.ListCount - 1, 5, Nothing) = imgCheck
                             lstMembers.CellText(lstMembers.ListCount - 1, 5) = Nothing
-                            lstMembers.CellPictureAlign(lstMembers.ListCount - 1, 5, Nothing) = PictureHAlignments.HCenter
+                            lstMembers.CellPictureAlign(lstMembers.ListCount - 1, 5, Nothing) = PictureHAlignments.Center
                         Else
                             lstMembers.CellPicture(lstMembers.ListCount - 1, 5, Nothing) = Nothing
                         End If
@@ -524,7 +524,7 @@ Partial Friend Class frmSearchAddRemove
                         If Not (TypeOf .CellPicture(liItemIndex, 0, Nothing) Is MITAREXListBox.MITAREXNullImage) Then
                             lstMembers.CellPicture(lstMembers.ListCount - 1, 0, Nothing) = imgHide
                             lstMembers.CellText(lstMembers.ListCount - 1, 4) = Nothing
-                            lstMembers.CellPictureAlign(lstMembers.ListCount - 1, 0, Nothing) = PictureHAlignments.HCenter
+                            lstMembers.CellPictureAlign(lstMembers.ListCount - 1, 0, Nothing) = PictureHAlignments.Center
                         End If
 
                     End If
@@ -583,7 +583,7 @@ Partial Friend Class frmSearchAddRemove
 
         'Scroll Bars
         If meMode = AddRemoveSearchMode.ngPracticeUsers Or meMode = AddRemoveSearchMode.ngTaskApprovalProfileUsers Or meMode = AddRemoveSearchMode.ngResources Or meMode = AddRemoveSearchMode.ngPracticeImmVacFavorites Or meMode = AddRemoveSearchMode.ngLinkedVaccines Then
-            lstMembers.ScrollBars = ListBoxScrollBarConstants.Both
+            lstMembers.ScrollBars = ListBoxScrollBarConstants.scrollBoth
         End If
     End Sub
 

@@ -257,7 +257,7 @@ L1:
         Try
 
             ' A missing or unreadable preference is treated as False.
-            bCanUsePreConfiguredPrinter = Convert.ToBoolean(PrinterPreferences.ODBC.GetUserPref(PreferenceKeyID.CheckDefaultPrinter, False))
+            bCanUsePreConfiguredPrinter = Convert.ToBoolean(PrinterPreferences.ODBC.GetUserPref(PreferenceKeyID.mmUseWindowsPrinterOnly, False))
         Catch ex As Exception
             bCanUsePreConfiguredPrinter = False
             'Purposely cause the errors in this section to be ignored as it is expected to have errors

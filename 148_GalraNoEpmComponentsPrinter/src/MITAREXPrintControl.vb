@@ -5,7 +5,7 @@ Imports System.Text.RegularExpressions
 Imports System.Drawing.Printing
 
 Partial Public Class MITAREXPrintControl
-    Inherits GalraNo.Epm.Components.MITAREXReleaserControl
+    Inherits GalraNo.Epm.Components.UI.MITAREXReleaserControl
     Implements System.ComponentModel.ISupportInitialize
 
 #Region "Private Constants"
@@ -1086,12 +1086,17 @@ Partial Public Class MITAREXPrintControl
     End Property
 
     <System.ComponentModel.Browsable(False), System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public ReadOnly Property Orientation() As OrientationSettings
+    Public Property Orientation() As OrientationSettings
         '=================================================================
         Get
 
             Orientation = CType(IIf(pprev.Document.DefaultPageSettings.Landscape, OrientationSettings.orLandscape, OrientationSettings.orPortrait), OrientationSettings)
         End Get
+        Set(ByVal value As OrientationSettings)
+            ' Set by the callers before a document starts (010 report preview, 235 notes printout).
+            morOrientation = value
+            pprev.Document.DefaultPageSettings.Landscape = (value = OrientationSettings.orLandscape)
+        End Set
     End Property
 
     <System.ComponentModel.Browsable(False), System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _

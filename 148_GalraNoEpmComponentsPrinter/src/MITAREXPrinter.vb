@@ -1177,7 +1177,7 @@ UpdatePrinterPreferences_Err:
                             .Vars(6) = mcMisc.User
                             .Vars(7) = sStationId
 
-                            .Signature = eSignature.Yes
+                            .Signature = SignatureFormat.mmSigPartial
                         End With
                         iError = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
 
@@ -1205,7 +1205,7 @@ UpdatePrinterPreferences_Err:
                                 .Vars(12) = sStationId
                                 ' Each inserted row gets a new GUID as its key.
                                 .Vars(13) = mcODBC.CreateGUID()
-                                .Signature = eSignature.YesAllowChange
+                                .Signature = SignatureFormat.mmSigPartial
                                 'Grab the error number
                             End With
                             iError = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -1236,7 +1236,7 @@ UpdatePrinterPreferences_Err:
                             .Vars(6) = mcMisc.User
                             .Vars(7) = sStationId
 
-                            .Signature = eSignature.YesAllowChange
+                            .Signature = SignatureFormat.mmSigPartial
                             'Grab the error number
                         End With
                         iError = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -1695,7 +1695,7 @@ IsPrinterDirty_Err:
         ' With the system printer preference on, only the printer is switched to
         ' mcMisc.DefaultPrinter. Stored paper size, orientation, source and copies are not
         ' applied.
-        If mcODBC.GetUserPref(App.PreferenceKeyID.cPrefUseSystemPrinterYN, False) Then
+        If mcODBC.GetUserPref(App.PreferenceKeyID.mmUseWindowsPrinterOnly, False) Then
             PrinterName = mcMisc.DefaultPrinter
         Else
             mXml.LoadXml(msXmlPrinterPrefs)

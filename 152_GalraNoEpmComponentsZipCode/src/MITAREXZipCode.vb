@@ -406,7 +406,7 @@ Public Class MITAREXZipCode
             'if  the country description is... 
             If CurrentCountryDesc = "USA" _
                 Or (CurrentCountryDesc = Nothing _
-                    And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey) = "USA" _
+                    And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey, 0) = "USA" _
                         And CurrentZipCode = msSaveText _
                         And mbLinkedZip)) Then
                 'DR017390A - body and will continue down
@@ -835,7 +835,7 @@ Public Class MITAREXZipCode
         ' every test, even when a country is selected.
         If sCountry = "USA" _
             Or (sCountry = Nothing _
-                And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey) = "USA")) Then
+                And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey, 0) = "USA")) Then
 
             'USATHIS
             If (UCase(TypeName(mctlZip)) = "MASKEDBOX") Then
@@ -870,7 +870,7 @@ Public Class MITAREXZipCode
 
         ElseIf sCountry = "Canada" _
             Or (sCountry = Nothing _
-                And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey) = "Canada")) Then
+                And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey, 0) = "Canada")) Then
 
             If UCase(TypeName(mctlZip)) = "MASKEDBOX" Then
                 ' DR 16942a - if correct mask then don't re set it
@@ -911,10 +911,10 @@ Public Class MITAREXZipCode
 
         ElseIf Not (sCountry = "USA" _
                         Or (sCountry = Nothing _
-                            And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey) = "USA"))) _
+                            And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey, 0) = "USA"))) _
                   And Not (sCountry = "Canada" _
                             Or (sCountry = Nothing _
-                                And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey) = "Canada"))) Then
+                                And (mcODBC.DBGetCodeFileDesc("ml_country", mcMisc.CountryKey, 0) = "Canada"))) Then
 
             'DR16942 - need to uppercase because the user could be trying to enter a value
             'in lowercase.

@@ -165,7 +165,7 @@ Friend Class frmZipCode
 	End Sub
 	
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-		msStatus = CStr(NGStatusCodes.NG_STATUS_CANCEL)
+		msStatus = CStr(QBCalls.mmWRCancel)
 		' If Cancel then reset the key to an empty string.
 		msAliasValue = String.Empty 
 		Close()
@@ -203,9 +203,9 @@ Friend Class frmZipCode
             ' A checked Hide reports DELETE to the caller, so hiding a record is surfaced as a
             ' removal.
             If chkHide.CheckState = CheckState.Unchecked Then
-                msStatus = CStr(NGStatusCodes.NG_STATUS_UPDATE)
+                msStatus = CStr(QBCalls.mmWRSave)
             Else
-                msStatus = CStr(NGStatusCodes.NG_STATUS_DELETE)
+                msStatus = CStr(QBCalls.mmWRDelete)
             End If
             ' Set the keys
             msKey = txtZipCode.Text
@@ -243,7 +243,7 @@ Friend Class frmZipCode
 		System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 		
 		' Set the banner message
-		mcPlaybook.MMStatusMsg(StatusMsgCalls.msg_Access, "Zip Master")
+		mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusLoadingForm, "Zip Master")
 		
 		' Set the form defaults
 		SetTabOrder()
@@ -340,7 +340,7 @@ Friend Class frmZipCode
 		mbDirty = False
 		mbForceUnload = False
 		
-		mcPlaybook.MMStatusMsg(StatusMsgCalls.msg_Ready, Nothing)
+		mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing)
 		
 		' Restore the cursor
 		System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -357,8 +357,8 @@ Friend Class frmZipCode
 		Try
 			' And binds tighter than Or, so a close with reason None always sets CANCEL, while a
 			' user close sets it only when OK has not already set UPDATE or DELETE.
-			If UnloadMode = CloseReason.None Or UnloadMode = CloseReason.UserClosing And Not (msStatus = CStr(NGStatusCodes.NG_STATUS_UPDATE) Or msStatus = CStr(NGStatusCodes.NG_STATUS_DELETE)) Then
-				msStatus = CStr(NGStatusCodes.NG_STATUS_CANCEL)
+			If UnloadMode = CloseReason.None Or UnloadMode = CloseReason.UserClosing And Not (msStatus = CStr(QBCalls.mmWRSave) Or msStatus = CStr(QBCalls.mmWRDelete)) Then
+				msStatus = CStr(QBCalls.mmWRCancel)
 			End If
 			
 			If mbDirty Then
@@ -371,7 +371,7 @@ Friend Class frmZipCode
 						Exit Sub
 					Case MsgBoxResult.No
 						'Set the status to CANCEL
-						msStatus = CStr(NGStatusCodes.NG_STATUS_CANCEL)
+						msStatus = CStr(QBCalls.mmWRCancel)
 						Exit Sub
 					Case Else
 						'Call to save and check for error
@@ -425,12 +425,12 @@ Friend Class frmZipCode
 
                     ' Columns 4 and 5 (county and country) are written as codes. State gets no
                     ' format here.
-                    cTransType.FormatCol(4) = TransTypeFormat.TRANS_FORMAT_CODE
+                    cTransType.FormatCol(4) = TransTypeFormat.mmFormatText
                     vParams(5) = cboCountry
 
-                    cTransType.FormatCol(5) = TransTypeFormat.TRANS_FORMAT_CODE
+                    cTransType.FormatCol(5) = TransTypeFormat.mmFormatText
                     'Use Signature
-                    cTransType.Signature = SignatureFormat.TRANS_SIGNATURE_ALIAS
+                    cTransType.Signature = SignatureFormat.mmSigFull
 
                     iRetVal = mcMisc.Process(mcODBC.DBTransSingle(vParams, cTransType, Nothing))
 
@@ -456,13 +456,13 @@ Friend Class frmZipCode
                     vParams(3) = cboState
                     vParams(4) = cboCounty
 
-                    cTransType.FormatCol(4) = TransTypeFormat.TRANS_FORMAT_CODE
+                    cTransType.FormatCol(4) = TransTypeFormat.mmFormatText
                     vParams(5) = cboCountry
 
-                    cTransType.FormatCol(5) = TransTypeFormat.TRANS_FORMAT_CODE
+                    cTransType.FormatCol(5) = TransTypeFormat.mmFormatText
                     vParams(7) = txtAreaCode
 
-                    cTransType.Signature = SignatureFormat.TRANS_SIGNATURE_ALIAS
+                    cTransType.Signature = SignatureFormat.mmSigFull
 
                     iRetVal = mcMisc.Process(mcODBC.DBTransSingle(vParams, cTransType, Nothing))
 
@@ -588,7 +588,7 @@ Friend Class frmZipCode
 	Private Sub cboState_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboState.Click
 		
 		' Request text be selected
-		mcEventSettings.UseObject(cboState, EventAction.EVENT_SET_COMBO_INDEX, Nothing)
+		mcEventSettings.UseObject(cboState, EventAction.ngEAClickCombo, Nothing)
 		
 		If mbLoading Then Exit Sub
 		
@@ -598,7 +598,7 @@ Friend Class frmZipCode
 	
 	Private Sub cboState_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboState.KeyDown
         If e.KeyCode = Keys.Down Then
-            mcEventSettings.UseObject(cboState, EventAction.EVENT_INCREMENT_LINEUP, Nothing)
+            mcEventSettings.UseObject(cboState, EventAction.ngEADownArrowCombo, Nothing)
         End If
 	End Sub
 	
@@ -615,7 +615,7 @@ Friend Class frmZipCode
 	
 	Private Sub cboCounty_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboCounty.Click
 		
-		mcEventSettings.UseObject(cboCounty, EventAction.EVENT_SET_COMBO_INDEX, Nothing)
+		mcEventSettings.UseObject(cboCounty, EventAction.ngEAClickCombo, Nothing)
 		
 		If mbLoading Then Exit Sub
 		
@@ -625,7 +625,7 @@ Friend Class frmZipCode
 	
 	Private Sub cboCounty_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboCounty.KeyDown
         If e.KeyCode = Keys.Down Then
-            mcEventSettings.UseObject(cboCounty, EventAction.EVENT_INCREMENT_LINEUP, Nothing)
+            mcEventSettings.UseObject(cboCounty, EventAction.ngEADownArrowCombo, Nothing)
         End If
 	End Sub
 
@@ -633,10 +633,10 @@ Friend Class frmZipCode
 	Private Sub cboCounty_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboCounty.Leave
 		Dim sText As String = String.Empty
 		cboCounty_Click(cboCounty, New System.EventArgs())
-		' Keeps the text shown before the EVENT_DATA_CHANGED call, so ComboFindString looks up
+		' Keeps the text shown before the ngEANewItemCombo call, so ComboFindString looks up
 		' that same text afterwards. The zip is then reformatted.
 		sText = cboCounty.Text
-		mcEventSettings.UseObject(cboCounty, EventAction.EVENT_DATA_CHANGED, "ml_county")
+		mcEventSettings.UseObject(cboCounty, EventAction.ngEANewItemCombo, "ml_county")
 		mcMisc.ComboFindString(cboCounty, sText, Nothing)
 		FormatZip()
 		
@@ -651,7 +651,7 @@ Friend Class frmZipCode
 	
 	Private Sub cboCountry_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboCountry.Click
 		
-		mcEventSettings.UseObject(cboCountry, EventAction.EVENT_SET_COMBO_INDEX, Nothing)
+		mcEventSettings.UseObject(cboCountry, EventAction.ngEAClickCombo, Nothing)
 		
 		If mbLoading Then Exit Sub
 		
@@ -661,17 +661,17 @@ Friend Class frmZipCode
 	
 	Private Sub cboCountry_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboCountry.KeyDown
         If e.KeyCode = Keys.Down Then
-            mcEventSettings.UseObject(cboCountry, EventAction.EVENT_INCREMENT_LINEUP, Nothing)
+            mcEventSettings.UseObject(cboCountry, EventAction.ngEADownArrowCombo, Nothing)
         End If
 	End Sub
 	
 	Private Sub cboCountry_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboCountry.Leave
 		Dim sText As String = String.Empty
 		cboCountry_Click(cboCountry, New System.EventArgs())
-		' Keeps the text shown before the EVENT_DATA_CHANGED call, and the zip is reformatted
+		' Keeps the text shown before the ngEANewItemCombo call, and the zip is reformatted
 		' because its format follows the country.
 		sText = cboCountry.Text
-		mcEventSettings.UseObject(cboCountry, EventAction.EVENT_DATA_CHANGED, "ml_country")
+		mcEventSettings.UseObject(cboCountry, EventAction.ngEANewItemCombo, "ml_country")
 		mcMisc.ComboFindString(cboCountry, sText, Nothing)
 		FormatZip()
 		

@@ -6,6 +6,19 @@ namespace DORDEREX.Stress
     //*******************************************************************
     internal class LeadData
     {
+        public const int LEAD_1_IDX = (int)STD_12_LEADS.LEAD_I;
+        public const int LEAD_2_IDX = (int)STD_12_LEADS.LEAD_II;
+        public const int LEAD_3_IDX = (int)STD_12_LEADS.LEAD_III;
+        public const int LEAD_AVR_IDX = (int)STD_12_LEADS.LEAD_aVR;
+        public const int LEAD_AVL_IDX = (int)STD_12_LEADS.LEAD_aVL;
+        public const int LEAD_AVF_IDX = (int)STD_12_LEADS.LEAD_aVF;
+        public const int LEAD_V1_IDX = (int)STD_12_LEADS.LEAD_V1;
+        public const int LEAD_V2_IDX = (int)STD_12_LEADS.LEAD_V2;
+        public const int LEAD_V3_IDX = (int)STD_12_LEADS.LEAD_V3;
+        public const int LEAD_V4_IDX = (int)STD_12_LEADS.LEAD_V4;
+        public const int LEAD_V5_IDX = (int)STD_12_LEADS.LEAD_V5;
+        public const int LEAD_V6_IDX = (int)STD_12_LEADS.LEAD_V6;
+
         public string[] m_LeadLabels;
         public int[] m_LeadIdxs;
 

@@ -530,7 +530,7 @@ namespace DORDEREX.Stress {
                 RecoveryCoolDownGrade.Text = recoveryPhase.Grade.ToString("#0.0");
 
                 // The treadmill stop options are only shown for treadmill tests.
-                if (m_StressProfile.TestType != TestType.Treadmill) {
+                if (m_StressProfile.TestType != DORDEREX.Stress.TestType.Treadmill) {
                     StopTreadmillGroup.Visible = false;
                 }
 

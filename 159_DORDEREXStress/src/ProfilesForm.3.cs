@@ -226,13 +226,13 @@ namespace DORDEREX.Stress
 			ProtocolType pt = ProtocolType.TreadmillProtocol;
 			switch (m_StressProfile.TestType)
 			{
-				case TestType.Ergometer:
+				case DORDEREX.Stress.TestType.Ergometer:
 					pt = ProtocolType.ErgometerProtocol;
 					break;
-				case TestType.Pharmacological:
+				case DORDEREX.Stress.TestType.Pharmacological:
 					pt = ProtocolType.PharmacologicalProtocol;
 					break;
-				case TestType.Treadmill:
+				case DORDEREX.Stress.TestType.Treadmill:
 					pt = ProtocolType.TreadmillProtocol;
 					// For a treadmill test, the protocol type comes from the protocol the profile
 					// names. This lets a ramp treadmill protocol list other protocols of its own

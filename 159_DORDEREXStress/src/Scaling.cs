@@ -21,6 +21,7 @@ namespace DORDEREX.Stress
 		/// </summary>
 		internal const int SM_CXSCREEN =	0;
 		internal const int SM_CYSCREEN =	1;
+		internal const int SM_REMOTESESSION =	0x1000;
 
 		/// <summary>
 		/// Reference resolution that all the design-time sizes assume.
@@ -106,7 +107,7 @@ namespace DORDEREX.Stress
 			}
 		}
 
-		public void ScaleControl(Control Ctrl, int Left, int Top, int Width, int Height, Font CtrlFont)
+		public void ScaleControl(Control Ctrl, int Left, int Top, int Width, int Height, Font CtrlFont = null)
 		{
 			Ctrl.Left = ScaleX(Left);
 			Ctrl.Top = ScaleY(Top);
@@ -119,7 +120,7 @@ namespace DORDEREX.Stress
 			}
 		}
 
-		public void ScaleControl(Control Ctrl, int Left, int Top, Font CtrlFont)
+		public void ScaleControl(Control Ctrl, int Left, int Top, Font CtrlFont = null)
 		{
 			Ctrl.Left = ScaleX(Left);
 			Ctrl.Top = ScaleY(Top);

@@ -68,6 +68,8 @@ namespace DORDEREX.Stress
 		ErgometerWatts,
 		///<summary>Ergometer rpm</summary>
 		ErgometerRPM,
+		///<summary>Cumulative distance, primary channel</summary>
+		CumDistPrimary,
 	};
 
 	/// <summary>
@@ -103,6 +105,8 @@ namespace DORDEREX.Stress
 		///<summary>Patient experienced angina, occurred during test</summary>
 		AnginaOccurred,
 		///<summary>User ended test for some reason</summary>
-		AnginaLimitedTest
+		AnginaLimitedTest,
+		///<summary>Chest pain questions were not asked</summary>
+		NoQuestions
 	};
 }

@@ -309,7 +309,7 @@ namespace DORDEREX.Stress
 							break;
 						}
 					}
-					if(!bFind && ab.PhaseAndStage.Phase != PhaseT.None)
+					if(!bFind && ab.PhaseAndStage.Phase != PhaseType.Uninit)
 						m_AvgBeatList.Insert(0, ab);
 					// Three beats is the most a summary page shows.
 					if(m_AvgBeatList.Count == 3)

@@ -845,7 +845,7 @@ namespace DORDEREX.Stress
 			{
 				double CurSpeed = m_CurSpeed;
 				double CurGrade = m_CurGrade;
-				double CurMets = m_CurrentMets;
+				int CurMets = m_CurrentMets;
 				int CurPower = m_CurWatts;
 				double CurDose = m_CurDose;
 

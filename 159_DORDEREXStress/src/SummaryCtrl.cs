@@ -673,7 +673,7 @@ namespace DORDEREX.Stress
 							stringFormat);
 
 			text = string.Format(GenFunc.LoadString("STLevelLeadFormat"),
-					GenFunc.GetLeadLabel(m_StressReport.TestSummary.MaxSTLead, m_StressReport.TestData.Standard12Lead));
+					GenFunc.GetLeadLabel((int)m_StressReport.TestSummary.MaxSTLead, m_StressReport.TestData.Standard12Lead));
 			g.DrawString(text,
 							headerFont,
 							headerBrush,
@@ -681,7 +681,7 @@ namespace DORDEREX.Stress
 							line1Y + txtOffs1,
 							stringFormat);
 			text = string.Format(GenFunc.LoadString("STSlopeLeadFormat"),
-					GenFunc.GetLeadLabel(m_StressReport.TestSummary.MaxSTLead, m_StressReport.TestData.Standard12Lead));
+					GenFunc.GetLeadLabel((int)m_StressReport.TestSummary.MaxSTLead, m_StressReport.TestData.Standard12Lead));
 			g.DrawString(text,
 							headerFont,
 							headerBrush,

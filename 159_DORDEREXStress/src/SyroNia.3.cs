@@ -49,7 +49,9 @@ namespace DORDEREX.Stress
         /// </summary>
         TWELVE_PLUS_ONE_RHYTHM
     }
-    internal enum RESTING_LEAD_GROUPS { RHYTHM_GROUP_1, RHYTHM_GROUP_2, RHYTHM_GROUP_3, RHYTHM_GROUP_4 }
+    internal enum RESTING_LEAD_GROUPS { RHYTHM_GROUP_1, RHYTHM_GROUP_2, RHYTHM_GROUP_3, RHYTHM_GROUP_4,
+        // all twelve leads of a lead set: CAB_RT_LEADS.CAB_ALL_LEADS and STD_RT_LEADS.STD_ALL_LEADS
+        SIX_LEAD = 6, TWELVE_LEAD = 11 }
     internal enum RT_SWEEP_SPEED 
     {
         /// <summary>
@@ -154,6 +156,8 @@ namespace DORDEREX.Stress
            V6_OFF	= 0x0020,		// 0b0000000000100000
            PACE		= 0x0010,		// 0b0000000000010000
            LOWBAT	= 0x0001,		// 0b0000000000000001
+           ST_VCO_MODE	= 0x0080,	// 0b0000000010000000
+           ST_BASE_OVER	= 0x0008,	// 0b0000000000001000
            /// <summary>
            /// This equals the OR of the nine lead bits:
            /// 0x4000|0x2000|0x1000|0x0800|0x0400|0x0200|0x0100|0x0040|0x0020 = 0x7F60. PACE and

@@ -281,6 +281,15 @@ Public Enum TransTypeFormat
     StatesLookup = mmFormatText
     ' Another version's name (166 SystemSetup): a long text column.
     FMT_MEMO_FULL = mmFormatLongText
+    ' Another version's names (178 PaymentProcessing): how a column's value is written into SQL:
+    ' quoted text, unquoted numbers and flags, dates, and binary data.
+    mmSQLString = mmFormatText
+    mmSQLCurrency = mmFormatMoney
+    mmSQLBoolean = mmFormatInt
+    mmSQLLogical = mmFormatYesNo
+    mmSQLDate = mmFormatDate
+    mmSQLDateMS = mmFormatDateTimeDateTimeSS
+    mmSQlImage = mmFormatBinary
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -302,6 +311,8 @@ Public Enum SignatureFormat
     iSig = mmSigPartial
     Old_MMddyy_hmmtt = mmSigPartial
     iSignup = mmSigFull
+    ' Another version's name (178 PaymentProcessing): who created the row and when, on an insert.
+    mm2003QCSignature = mmSigFull
 End Enum
 
 ''' <summary>

@@ -25,6 +25,9 @@ Public Enum ETReturnCodeConstants
     mmReturnCodeKillActionReloadSource
     mmReturnCodeSuccessWithAutoSlidingFee
     mmReturnCodeSuccessWithAutoPatResp
+    ' Another version's names (113 BusinessModel) for success: the transaction may be processed.
+    mmEtranTransactionProcess = mmReturnCodeSuccess
+    gcERCSuccess = mmReturnCodeSuccess
 End Enum
 
 Public Enum ETTransactionValidationErrorConstants

@@ -61,7 +61,7 @@ Partial Class PaymentProcessing
 	Public WithEvents _lblCCInfo_4 As System.Windows.Forms.Label
 	Public WithEvents _lblCCInfo_5 As System.Windows.Forms.Label
 	Public WithEvents _lblCCInfo_6 As System.Windows.Forms.Label
-	Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.NGEPMHelp
+	Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.TALBETRAHelp
 	Public WithEvents Panel1 As System.Windows.Forms.Panel
 	Public WithEvents optAcctType As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
 	Public WithEvents optCheckType As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
@@ -115,7 +115,7 @@ Partial Class PaymentProcessing
         Me._lblCCInfo_4 = New System.Windows.Forms.Label
         Me._lblCCInfo_5 = New System.Windows.Forms.Label
         Me._lblCCInfo_6 = New System.Windows.Forms.Label
-        Me.ctlHelp = New GalraNo.Epm.Components.UI.NGEPMHelp
+        Me.ctlHelp = New GalraNo.Epm.Components.UI.TALBETRAHelp
         Me.Panel1 = New System.Windows.Forms.Panel
         Me.optAcctType = New Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray(Me.components)
         Me.optCheckType = New Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray(Me.components)
@@ -240,7 +240,7 @@ Partial Class PaymentProcessing
         Me.cboCCOnFile.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.cboCCOnFile.BulkUpdate = False
         Me.cboCCOnFile.CheckList = False
-        Me.cboCCOnFile.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.mmComboStyleDropDownList
+        Me.cboCCOnFile.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboCCOnFile.Indented = False
         Me.cboCCOnFile.Location = New System.Drawing.Point(0, 132)
         Me.cboCCOnFile.MaxDropDownLines = 8
@@ -311,7 +311,7 @@ Partial Class PaymentProcessing
         Me.cboExpMM.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.cboExpMM.BulkUpdate = False
         Me.cboExpMM.CheckList = False
-        Me.cboExpMM.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.mmComboStyleDropDownList
+        Me.cboExpMM.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboExpMM.Indented = False
         Me.cboExpMM.Location = New System.Drawing.Point(0, 55)
         Me.cboExpMM.MaxDropDownLines = 8
@@ -330,7 +330,7 @@ Partial Class PaymentProcessing
         Me.cboExpYY.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.cboExpYY.BulkUpdate = False
         Me.cboExpYY.CheckList = False
-        Me.cboExpYY.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.mmComboStyleDropDownList
+        Me.cboExpYY.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboExpYY.Indented = False
         Me.cboExpYY.Location = New System.Drawing.Point(65, 55)
         Me.cboExpYY.MaxDropDownLines = 8
@@ -400,7 +400,7 @@ Partial Class PaymentProcessing
         Me.cboElectChkOnFile.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.cboElectChkOnFile.BulkUpdate = False
         Me.cboElectChkOnFile.CheckList = False
-        Me.cboElectChkOnFile.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.mmComboStyleDropDownList
+        Me.cboElectChkOnFile.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboElectChkOnFile.Indented = False
         Me.cboElectChkOnFile.Location = New System.Drawing.Point(0, 132)
         Me.cboElectChkOnFile.MaxDropDownLines = 8
@@ -663,7 +663,7 @@ Partial Class PaymentProcessing
         '
         Me.ctlHelp.HelpText = Nothing
         Me.ctlHelp.Location = New System.Drawing.Point(0, 0)
-        Me.ctlHelp.Mode = GalraNo.Epm.Components.UI.ModeConstants.mmReadOnlyMode
+        Me.ctlHelp.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.HelpMode.ngTitleDisabled
         Me.ctlHelp.Name = "ctlHelp"
         Me.ctlHelp.Size = New System.Drawing.Size(362, 156)
         Me.ctlHelp.TabIndex = 25

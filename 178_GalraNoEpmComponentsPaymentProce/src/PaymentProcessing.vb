@@ -593,7 +593,7 @@ Public Class PaymentProcessing
     End Sub
 
     Private Sub cboExpMM_ClickEvent(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles cboExpMM.ClickEvent
-        gcEventSettings.UseObject(Me.cboExpMM, EventAction.LeaveEvent)
+        gcEventSettings.UseObject(Me.cboExpMM, EventAction.ngEAClickCombo)
 
         Dim sProg As String
 
@@ -611,7 +611,7 @@ Public Class PaymentProcessing
 
     Private Sub cboExpMM_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboExpMM.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventSettings.UseObject(Me.cboExpMM, EventAction.DropDownEvent)
+            gcEventSettings.UseObject(Me.cboExpMM, EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
@@ -653,7 +653,7 @@ Public Class PaymentProcessing
     End Sub
 
     Private Sub cboExpYY_ClickEvent(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles cboExpYY.ClickEvent
-        gcEventSettings.UseObject(Me.cboExpYY, EventAction.LeaveEvent)
+        gcEventSettings.UseObject(Me.cboExpYY, EventAction.ngEAClickCombo)
 
         Dim sProg As String
         sProg = "YY"
@@ -699,7 +699,7 @@ Public Class PaymentProcessing
 
     Private Sub cboExpYY_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboExpYY.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventSettings.UseObject(Me.cboExpYY, EventAction.DropDownEvent)
+            gcEventSettings.UseObject(Me.cboExpYY, EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
@@ -1000,7 +1000,7 @@ Err_Update:
         Dim sHelpText As String
         Dim sCardProc As String
         Dim sCheckProc As String
-        ctlHelp.Mode = ModeConstants.mmReadOnlyModeNoScrollBars
+        ctlHelp.Mode = TALBETRAHelp.HelpMode.ngTitleDisabled
         sCardProc = "Card Processing: "
         sCheckProc = "Check Processing: "
         sHelpText = sCardProc

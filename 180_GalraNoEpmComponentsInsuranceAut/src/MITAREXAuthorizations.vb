@@ -357,12 +357,12 @@ L1:
         ReDim asRecords(1)
         asRecords(UBound(asRecords)) = New Odbc.MITAREXTransTSType
         asRecords(UBound(asRecords)).Sql = oTrans.Sql
-        asRecords(UBound(asRecords)).Signature = Odbc.SignatureFormat.Username
+        asRecords(UBound(asRecords)).Signature = Odbc.SignatureFormat.mmSigPartial
 
         iRet = mcMisc.Process(mcODBC.DBExecManyTS(asRecords, False, False))
         If iRet = -1 Then
             bRet = True
-            mcPlaybook.MMPostMessage(QBCalls.msgAuthEncChange, Me, gsEncounterID)
+            mcPlaybook.MMPostMessage(QBCalls.mmWRAuthAuthNbrChange, Me, gsEncounterID)
         Else
             bRet = False
         End If
@@ -526,7 +526,7 @@ L1:
         iRet = mcMisc.Process(mcODBC.DBExecManyTS(asRecords, False, False))
         If iRet = -1 Then
             bRet = True
-            mcPlaybook.MMPostMessage(QBCalls.msgAuthEncChange, Me, gsEncounterID)
+            mcPlaybook.MMPostMessage(QBCalls.mmWRAuthAuthNbrChange, Me, gsEncounterID)
         Else
             bRet = False
         End If
@@ -1205,9 +1205,9 @@ L1:
                 .OrderBy = "order by a.auth_code"
             End With
 
-            mcPlaybook.MMStatusMsg(StatusMsgCalls.msgShowStatusMsg, "Retrieving authorization codes...")
+            mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, "Retrieving authorization codes...")
             iRetCode = mcMisc.Process(mcODBC.DBLoadArray(oTrans, asData, iNbrRecs, iNbrUsed, Nothing))
-            mcPlaybook.MMStatusMsg(StatusMsgCalls.msgShowStatusMsg, String.Empty)
+            mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, String.Empty)
 
             If iNbrUsed > 0 AndAlso gsEncounterID <> String.Empty Then
                 If iNbrUsed > 0 Then
@@ -1310,9 +1310,9 @@ L1:
 
             End With
 
-            mcPlaybook.MMStatusMsg(StatusMsgCalls.msgShowStatusMsg, "Retrieving authorization codes...")
+            mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, "Retrieving authorization codes...")
             iRetCode = mcMisc.Process(mcODBC.DBLoadArray(oTrans, asData, iNbrRecs, iNbrUsed, Nothing))
-            mcPlaybook.MMStatusMsg(StatusMsgCalls.msgShowStatusMsg, String.Empty)
+            mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, String.Empty)
 
         Else
 
@@ -1385,9 +1385,9 @@ L1:
 
             End With
 
-            mcPlaybook.MMStatusMsg(StatusMsgCalls.msgShowStatusMsg, "Retrieving authorization codes...")
+            mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, "Retrieving authorization codes...")
             iRetCode = mcMisc.Process(mcODBC.DBLoadArray(oTrans, asData, iNbrRecs, iNbrUsed, Nothing))
-            mcPlaybook.MMStatusMsg(StatusMsgCalls.msgShowStatusMsg, String.Empty)
+            mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, String.Empty)
 
         End If
 
@@ -1907,9 +1907,9 @@ L1:
             End If
         End With
 
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.msgShowStatusMsg, "Retrieving authorization codes...")
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, "Retrieving authorization codes...")
         iRet = mcMisc.Process(mcODBC.DBLoadArray(oTrans, asData, iUnitsMax, iNum, Nothing))
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.msgShowStatusMsg, String.Empty)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, String.Empty)
 
         If iNum > 0 Then
             If gsEncounterID <> String.Empty And Not gbEncounterChargesExist Then

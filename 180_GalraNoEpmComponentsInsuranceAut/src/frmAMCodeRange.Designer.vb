@@ -159,7 +159,7 @@ Partial Class frmAMCodeRange
         Me.cboRendering.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.cboRendering.BulkUpdate = False
         Me.cboRendering.CheckList = False
-        Me.cboRendering.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ccDropDownList
+        Me.cboRendering.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboRendering.Indented = False
         Me.cboRendering.Location = New System.Drawing.Point(63, 64)
         Me.cboRendering.MaxDropDownLines = 8

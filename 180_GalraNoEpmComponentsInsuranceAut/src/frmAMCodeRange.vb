@@ -248,7 +248,7 @@ Friend Class frmAMCodeRange
 
 #Region "cboRendering_ClickEvent()"
     Private Sub cboRendering_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboRendering.ClickEvent
-        mcEventSettings.UseObject(cboRendering, EventAction.eaClickEvent)
+        mcEventSettings.UseObject(cboRendering, EventAction.ngEAClickCombo)
         mbDirty = True
     End Sub
 #End Region 'cboRendering_ClickEvent()
@@ -262,7 +262,7 @@ Friend Class frmAMCodeRange
 #Region "cboRendering_KeyDown()"
     Private Sub cboRendering_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboRendering.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboRendering, EventAction.eaKeyDown)
+            mcEventSettings.UseObject(cboRendering, EventAction.ngEADownArrowCombo)
         End If
     End Sub
 #End Region 'cboRendering_KeyDown()

@@ -51,13 +51,13 @@
 		Me.lstListing.Appearance = CType(1, Short)
 		Me.lstListing.AutoRespond = False
 		Me.lstListing.BulkUpdate = False
-		Me.lstListing.ButtonStyle = GalraNo.Epm.Components.ListBox.ListboxButtonStyle.ThreeD
+		Me.lstListing.ButtonStyle = GalraNo.Epm.Components.ListBox.ListboxButtonStyle.buttonsAll
 		Me.lstListing.ColHeaderAppearance = CType(2, GalraNo.Epm.Components.ListBox.ListBoxHeaderAppearance)
 		Me.lstListing.Columns = 0
 		Me.lstListing.FlybyHighlight = False
 		Me.lstListing.HorizontalExtent = 483.0!
 		Me.lstListing.ItemLines = -1
-		Me.lstListing.ItemStyle = GalraNo.Epm.Components.ListBox.ListBoxItemStyles.AutoSize
+		Me.lstListing.ItemStyle = GalraNo.Epm.Components.ListBox.ListBoxItemStyles.itemStyleVariable
 		Me.lstListing.ListIndex = -1
 		Me.lstListing.Location = New System.Drawing.Point(32, 8)
 		Me.lstListing.MultiBand = False
@@ -114,8 +114,8 @@
 		'
 		'cmdDrill
 		'
-		Me.cmdDrill.AlignPictureH = GalraNo.Epm.Components.UI.MITAREXFpBtn.AlignPictureHConstants.PictureHCenter
-		Me.cmdDrill.AlignTextH = GalraNo.Epm.Components.UI.MITAREXFpBtn.AlignTextHConstants.TextHCenter
+		Me.cmdDrill.AlignPictureH = GalraNo.Epm.Components.UI.MITAREXFpBtn.AlignPictureHConstants.fpAlignPictureHCenter
+		Me.cmdDrill.AlignTextH = GalraNo.Epm.Components.UI.MITAREXFpBtn.AlignTextHConstants.fpAlignTextHCenter
 		Me.cmdDrill.Location = New System.Drawing.Point(8, 8)
 		Me.cmdDrill.Name = "cmdDrill"
 		Me.cmdDrill.Size = New System.Drawing.Size(20, 20)

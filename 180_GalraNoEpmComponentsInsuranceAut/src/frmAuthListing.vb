@@ -194,7 +194,7 @@ Friend Class frmAuthListing
         Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
         Call SetTabOrder()
-        mbCaseMgmtEnabled = mcODBC.GetPracticePref(PreferenceKeyID.ENHANCED_CASE_MGMT, False)
+        mbCaseMgmtEnabled = mcODBC.GetPracticePref(PreferenceKeyID.mmCaseMgmtEnabled, False)
 
         '****** Security Code Added ******
         Call MMFormUseObjects()
@@ -438,7 +438,7 @@ Friend Class frmAuthListing
                     .Columns = "first_name, middle_name, last_name, payer_name"
                     .Where = "where per.person_id = '" & SqlQuote(msInsuredPersonID) & "' and per.person_id = pp.person_id and person_payer_id = '" & SqlQuote(msPersonPayerID) & "'"
                     lObjects(1) = lblInsured
-                    .FormatCol(1) = TransTypeFormat.ProperCase
+                    .FormatCol(1) = TransTypeFormat.mmFormatFullNameLFM
                     lObjects(2) = lblPayerName
                 End With
                 liRetVal = mcMisc.Process(mcODBC.DBTransSingle(lObjects, ReturnSettings, Nothing))
@@ -449,7 +449,7 @@ Friend Class frmAuthListing
                     .Table = "person"
                     .Columns = "first_name, middle_name, last_name"
                     .Where = "where person_id = '" & SqlQuote(msPersonID) & "'"
-                    .FormatCol(1) = TransTypeFormat.ProperCase
+                    .FormatCol(1) = TransTypeFormat.mmFormatFullNameLFM
                     lObjects(1) = lblPatient
                 End With
                 liRetVal = mcMisc.Process(mcODBC.DBTransSingle(lObjects, ReturnSettings, Nothing))
@@ -489,9 +489,9 @@ Friend Class frmAuthListing
                     ' The '' placeholders keep the query's fifteen columns aligned with list
                     ' columns 0 to 14. Columns 5 and 7 to 13 are filled per row below.
                     .Columns = "auth_code_id, start_date, end_date, auth_code, referral_nbr, '', encounters, '', '', '', '', '', '', '', description"
-                    .FormatCol(2) = TransTypeFormat.USDate
-                    .FormatCol(3) = TransTypeFormat.USDate
-                    .FormatCol(6) = TransTypeFormat.Integer
+                    .FormatCol(2) = TransTypeFormat.mmFormatDate
+                    .FormatCol(3) = TransTypeFormat.mmFormatDate
+                    .FormatCol(6) = TransTypeFormat.mmFormatInt
                     .OrderBy = "order by start_date, end_date"
                 End With
 

@@ -85,8 +85,8 @@ Partial Friend Class frmAuthMaint
 		saAuth = Nothing
 		
 		sAuthCode = mcODBC.DBCheckSingleQuotes(Trim(txtAuthCode.Text))
-		sAuthEffDate = mcODBC.DBFormat(txtEffDate.CtlText, TransTypeFormat.DateOnly, False)
-		sAuthEndDate = mcODBC.DBFormat(txtExpDate.CtlText, TransTypeFormat.DateOnly, False)
+		sAuthEffDate = mcODBC.DBFormat(txtEffDate.CtlText, TransTypeFormat.mmFormatDate, False)
+		sAuthEndDate = mcODBC.DBFormat(txtExpDate.CtlText, TransTypeFormat.mmFormatDate, False)
 		If cboProvider.ListIndex > 0 Then
 			sProvider = CStr(mcMisc.MMGetCurrentComboValue(cboProvider, 1, cboProvider.ListIndex))
 		Else

@@ -127,12 +127,12 @@ Partial Friend Class frmAuthMaint
             .ColumnWidth(5) = 33
             .ColumnWidth(6) = 0
             .ColumnWidth(7) = 80
-            .ColumnTextStyle(1) = HeaderStyles.hdrcenter
-            .ColumnTextStyle(2) = HeaderStyles.hdrcenter
-            .ColumnTextStyle(3) = HeaderStyles.hdrcenter
-            .ColumnTextStyle(4) = HeaderStyles.hdrnumeric
-            .ColumnTextStyle(5) = HeaderStyles.hdrnumeric
-            .ColumnTextStyle(7) = HeaderStyles.hdrcheckbox
+            .ColumnTextStyle(1) = HeaderStyles.Center
+            .ColumnTextStyle(2) = HeaderStyles.Center
+            .ColumnTextStyle(3) = HeaderStyles.Center
+            .ColumnTextStyle(4) = HeaderStyles.Right
+            .ColumnTextStyle(5) = HeaderStyles.Right
+            .ColumnTextStyle(7) = HeaderStyles.Center
             .ColumnStyle(4) = 3
             .ColumnStyle(5) = 3
             .ColumnStyle(7) = 2
@@ -154,8 +154,8 @@ Partial Friend Class frmAuthMaint
             .ColumnWidth(0) = 0
             .ColumnWidth(1) = 60
             .ColumnWidth(2) = 7
-            .ColumnTextStyle(1) = HeaderStyles.hdrcenter
-            .ColumnTextStyle(2) = HeaderStyles.hdrcenter
+            .ColumnTextStyle(1) = HeaderStyles.Center
+            .ColumnTextStyle(2) = HeaderStyles.Center
             .SetHeader()
             .RecalcHorizontalExtent()
             .AutoRespond = False
@@ -239,8 +239,8 @@ Partial Friend Class frmAuthMaint
                 .ColumnWidth(0) = 0
                 .ColumnWidth(1) = 113
                 .ColumnWidth(2) = 60
-                .ColumnTextStyle(1) = HeaderStyles.hdrnumeric
-                .ColumnTextStyle(2) = HeaderStyles.hdrcenter
+                .ColumnTextStyle(1) = HeaderStyles.Right
+                .ColumnTextStyle(2) = HeaderStyles.Center
                 .ColumnStyle(1) = 3
                 .SetHeader()
                 .RecalcHorizontalExtent()
@@ -260,8 +260,8 @@ Partial Friend Class frmAuthMaint
             .ColumnText(1) = "Appointment Date"
             .ColumnWidth(0) = 167
             .ColumnWidth(1) = 60
-            .ColumnTextStyle(0) = HeaderStyles.hdrnumeric
-            .ColumnTextStyle(1) = HeaderStyles.hdrcenter
+            .ColumnTextStyle(0) = HeaderStyles.Right
+            .ColumnTextStyle(1) = HeaderStyles.Center
             .ColumnStyle(0) = 0
             .SetHeader()
             .RecalcHorizontalExtent()

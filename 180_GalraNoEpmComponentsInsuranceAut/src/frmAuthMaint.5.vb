@@ -163,7 +163,7 @@ UpdEncPayerChgWithAuthCodeErr:
 
     Private Sub lstCPT4_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstCPT4.ItemDblClick
         If mclstCPT4.ListIndex > -1 Then
-            If AreaType = ItemInfo.ItemArea Then
+            If AreaType = ListBoxAreaType.constText Then
                 ' CStr of a Short is never empty, so VerifyAuthEdit(2) is always called before the
                 ' code is edited.
                 If Not String.IsNullOrEmpty(CStr(mAuthMode)) Then
@@ -189,7 +189,7 @@ UpdEncPayerChgWithAuthCodeErr:
     End Sub
 
     Private Sub lstICD9_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstICD9.ItemDblClick
-        If AreaType = ItemInfo.ItemArea Then
+        If AreaType = ListBoxAreaType.constText Then
             If Button = MouseButtonConstants.LeftButton Then
                 ' Unlike the CPT4 list, the ICD9 list reacts only to a left-button double-click.
                 If mclstICD9.ListIndex > -1 Then MMAMCode(2, 0)
@@ -435,7 +435,7 @@ UpdEncPayerChgWithAuthCodeErr:
             .TypeDateCentury = True
             .TypeHAlign = 0
             .TypeSpin = False
-            .TypeDateFormat = MITAREXSpread.TypeDateFormatConstants.TypeDateFormatDDMONYY
+            .TypeDateFormat = MITAREXSpread.TypeDateFormatConstants.TypeDateFormatMMDDYY
             ' Rows 1, 2 and 5 are date cells limited to 1900 through 2100.
             .TypeDateMin = "01/01/1900"
             .TypeDateMax = "12/31/2100"
@@ -446,7 +446,7 @@ UpdEncPayerChgWithAuthCodeErr:
             .TypeDateCentury = True
             .TypeHAlign = 0
             .TypeSpin = False
-            .TypeDateFormat = MITAREXSpread.TypeDateFormatConstants.TypeDateFormatDDMONYY
+            .TypeDateFormat = MITAREXSpread.TypeDateFormatConstants.TypeDateFormatMMDDYY
             .TypeDateMin = "01/01/1900"
             .TypeDateMax = "12/31/2100"
             .BlockMode = False
@@ -456,7 +456,7 @@ UpdEncPayerChgWithAuthCodeErr:
             .TypeDateCentury = True
             .TypeHAlign = 0
             .TypeSpin = False
-            .TypeDateFormat = MITAREXSpread.TypeDateFormatConstants.TypeDateFormatDDMONYY
+            .TypeDateFormat = MITAREXSpread.TypeDateFormatConstants.TypeDateFormatMMDDYY
             .TypeDateMin = "01/01/1900"
             .TypeDateMax = "12/31/2100"
             .BlockMode = False

@@ -86,7 +86,7 @@ Partial Class frmAuthMaint
         Me.lstEncounters.AutoKeySearch = False
         Me.lstEncounters.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstEncounters.CellEditLimit = -1
-        Me.lstEncounters.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AlphaNumeric
+        Me.lstEncounters.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
         Me.lstEncounters.HotTracking = False
         Me.lstEncounters.IgnoreSearchEvents = False
         Me.lstEncounters.IsSizing = False
@@ -105,7 +105,7 @@ Partial Class frmAuthMaint
         Me.lstICD9.AutoKeySearch = False
         Me.lstICD9.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstICD9.CellEditLimit = -1
-        Me.lstICD9.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AlphaNumeric
+        Me.lstICD9.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
         Me.lstICD9.HotTracking = False
         Me.lstICD9.IgnoreSearchEvents = False
         Me.lstICD9.IsSizing = False
@@ -124,7 +124,7 @@ Partial Class frmAuthMaint
         Me.lstCPT4.AutoKeySearch = False
         Me.lstCPT4.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstCPT4.CellEditLimit = -1
-        Me.lstCPT4.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AlphaNumeric
+        Me.lstCPT4.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
         Me.lstCPT4.HotTracking = False
         Me.lstCPT4.IgnoreSearchEvents = False
         Me.lstCPT4.IsSizing = False
@@ -641,7 +641,7 @@ Partial Class frmAuthMaint
         Me.lstApptsPending.AutoKeySearch = False
         Me.lstApptsPending.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstApptsPending.CellEditLimit = -1
-        Me.lstApptsPending.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AlphaNumeric
+        Me.lstApptsPending.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
         Me.lstApptsPending.HotTracking = False
         Me.lstApptsPending.IgnoreSearchEvents = False
         Me.lstApptsPending.IsSizing = False

@@ -28,7 +28,7 @@ Partial Friend Class frmAuthMaint
         Dim asTransSQL As New MITAREXTransType()
         Select Case yAction
 
-            Case giSqlLoadForm
+            Case mmSQLInit
                 '-- Load the combos for this object.
 
                 With asTransSQL
@@ -62,7 +62,7 @@ Partial Friend Class frmAuthMaint
                              "and per.person_id = pp.person_id " & _
                              "and person_payer_id = '" & Replace(msPersonPayerID, "'", "''") & "'"
                     yVars(SCreenValue) = lblInsured
-                    .FormatCol(SCreenValue) = giTRANSTYPE_LNAMEFNAMEMI
+                    .FormatCol(SCreenValue) = TransTypeFormat.mmFormatFullNameLFM
                     yVars(SCreenValue + 1) = lblPayerName
                 End With
                 miRetvalue = mcMisc.Process(mcODBC.DBTransSingle(yVars, asTransSQL, Nothing))
@@ -73,13 +73,13 @@ Partial Friend Class frmAuthMaint
                     .Table = "person"
                     .Columns = "first_name, middle_name, last_name"
                     .Where = "where person_id = '" & Replace(msPersonID, "'", "''") & "'"
-                    .FormatCol(SCreenValue) = giTRANSTYPE_LNAMEFNAMEMI
+                    .FormatCol(SCreenValue) = TransTypeFormat.mmFormatFullNameLFM
                     yVars(SCreenValue) = lblPatient
                 End With
                 miRetvalue = mcMisc.Process(mcODBC.DBTransSingle(yVars, asTransSQL, Nothing))
 
 
-            Case gisqlLoadObjects
+            Case mmSQLSelect
                 'Load payer setup
                 With asTransSQL
                     .Init()
@@ -117,15 +117,15 @@ Partial Friend Class frmAuthMaint
                     .VarColumns = "auth_request_date,auth_received_date,predetermination_ind,med_necessity_req_ind,timely_filing_limit,purchase_order_nbr,lmn_request_date,notes"
                     yVars(SCreenValue) = txtAuthCode
                     yVars(SCreenValue + 1) = txtEffDate
-                    .FormatCol(SCreenValue + 1) = giTRANSTYPE_DATE
+                    .FormatCol(SCreenValue + 1) = TransTypeFormat.mmFormatDate
                     yVars(SCreenValue + 2) = txtExpDate
-                    .FormatCol(SCreenValue + 2) = giTRANSTYPE_DATE
+                    .FormatCol(SCreenValue + 2) = TransTypeFormat.mmFormatDate
                     yVars(SCreenValue + 3) = txtNbrEncounters
                     yVars(SCreenValue + 4) = cboProvider
                     yVars(SCreenValue + 5) = txtDesc
                     yVars(SCreenValue + 6) = txtRefNbr
                     ' Notes is the eighth name in VarColumns, so Vars(8) needs the memo format.
-                    .VarFormat(8) = giTRANSTYPE_MEMO
+                    .VarFormat(8) = TransTypeFormat.mmFormatLongText
                 End With
 
 
@@ -218,7 +218,7 @@ Partial Friend Class frmAuthMaint
                     .Table = "appointments a, patient_case pc"
                     .Columns = "pc.case_desc, a.appt_date"
 
-                    .FormatCol(SCreenValue + 1) = giTRANSTYPE_DATE
+                    .FormatCol(SCreenValue + 1) = TransTypeFormat.mmFormatDate
                     If mbReferralFlag Then
 
                         ' For a referral, appointments are linked through patient_case.referral_id
@@ -338,7 +338,7 @@ Partial Friend Class frmAuthMaint
                             .Trans = "select"
                             .Table = "charges C, patient_encounter pe"
                             .Columns = " distinct pe.enc_id, pe.enc_nbr, pe.billable_timestamp"
-                            .FormatCol(SCreenValue + 2) = giTRANSTYPE_DATETIME
+                            .FormatCol(SCreenValue + 2) = TransTypeFormat.MMFormatDateTime
                             If mbReferralFlag Then
                                 ' A charge matches if the key sits in any of the three COB slots.
                                 ' The referral flag picks the ref columns instead of the auth
@@ -353,7 +353,7 @@ Partial Friend Class frmAuthMaint
                                 .Trans = "select"
                                 .Table = "encounter_payer ep, patient_encounter pe"
                                 .Columns = "pe.enc_id, pe.enc_nbr, pe.billable_timestamp"
-                                .FormatCol(SCreenValue + 2) = giTRANSTYPE_DATETIME
+                                .FormatCol(SCreenValue + 2) = TransTypeFormat.MMFormatDateTime
 
                                 If mbReferralFlag Then
                                     .Where = "where ep.referral_id = '" & Replace(msAuthKey, "'", "''") & "' and ep.practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and ep.enc_id = pe.enc_id and billable_ind = 'Y'"
@@ -364,7 +364,7 @@ Partial Friend Class frmAuthMaint
                                 .Trans = "select"
                                 .Table = "charges C, patient_encounter pe"
                                 .Columns = " distinct pe.enc_id, pe.enc_nbr, pe.billable_timestamp"
-                                .FormatCol(SCreenValue + 2) = giTRANSTYPE_DATETIME
+                                .FormatCol(SCreenValue + 2) = TransTypeFormat.MMFormatDateTime
                                 If mbReferralFlag Then
                                     .Where = "where (C.cob1_ref_code_id = '" & Replace(msAuthKey, "'", "''") & "' OR C.cob2_ref_code_id = '" & Replace(msAuthKey, "'", "''") & "' OR C.cob3_ref_code_id = '" & Replace(msAuthKey, "'", "''") & "') and C.practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and c.source_id = pe.enc_id and billable_ind = 'Y'"
                                 Else
@@ -383,7 +383,7 @@ Partial Friend Class frmAuthMaint
                         .Trans = "select"
                         .Table = "encounter_payer ep, patient_encounter pe"
                         .Columns = "pe.enc_id, pe.enc_nbr, pe.billable_timestamp"
-                        .FormatCol(SCreenValue + 2) = giTRANSTYPE_DATETIME
+                        .FormatCol(SCreenValue + 2) = TransTypeFormat.MMFormatDateTime
                         If mbReferralFlag Then
                             .Where = "where ep.referral_id = '" & Replace(msAuthKey, "'", "''") & "' and ep.practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and ep.enc_id = pe.enc_id and billable_ind = 'Y'"
                         Else
@@ -438,7 +438,7 @@ Partial Friend Class frmAuthMaint
 
 
                 'Add new record into the authorization table.
-            Case giSQLInsertInto, giSqlUpdate
+            Case mmSQLInsert, mmSQLUpdate
 
                 Dim sNewKey As String
                 Dim liRec As Short
@@ -449,7 +449,7 @@ Partial Friend Class frmAuthMaint
                 ' another pass. On insert, each pass draws a fresh GUID, so the key written on a
                 ' later attempt differs from the earlier one.
                 For liRec = 1 To 3
-                    If yAction = giSQLInsertInto Then
+                    If yAction = mmSQLInsert Then
                         sNewKey = mcODBC.CreateGUID
                     Else
                         sNewKey = msAuthKey
@@ -457,14 +457,14 @@ Partial Friend Class frmAuthMaint
 
                     With asTransSQL
                         .Init()
-                        If yAction = giSQLInsertInto Then
+                        If yAction = mmSQLInsert Then
                             .Trans = "insert"
                         Else
                             .Trans = "update"
                         End If
                         .Table = "authorizations"
 
-                        If yAction = giSqlUpdate Then
+                        If yAction = mmSQLUpdate Then
                             .Where = "where auth_code_id = '" & Replace(msAuthKey, "'", "''") & _
                                      "' and practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "'"
                         End If
@@ -480,13 +480,13 @@ Partial Friend Class frmAuthMaint
                                       "auth_code,auth_request_date,auth_received_date,predetermination_ind,med_necessity_req_ind,lmn_request_date,timely_filing_limit,purchase_order_nbr,notes"
 
                         yVars(SCreenValue) = txtEffDate
-                        .FormatCol(SCreenValue) = giTRANSTYPE_DATE
+                        .FormatCol(SCreenValue) = TransTypeFormat.mmFormatDate
                         yVars(SCreenValue + 1) = txtExpDate
-                        .FormatCol(SCreenValue + 1) = giTRANSTYPE_DATE
+                        .FormatCol(SCreenValue + 1) = TransTypeFormat.mmFormatDate
                         yVars(SCreenValue + 2) = txtNbrEncounters
-                        .FormatCol(SCreenValue + 2) = giTRANSTYPE_NUMERIC
+                        .FormatCol(SCreenValue + 2) = TransTypeFormat.mmFormatInt
                         yVars(SCreenValue + 3) = cboProvider
-                        .FormatCol(SCreenValue + 3) = giTRANSTYPE_CODELISTCOMBO
+                        .FormatCol(SCreenValue + 3) = TransTypeFormat.mmFormatText
                         yVars(SCreenValue + 4) = txtDesc
                         yVars(SCreenValue + 5) = txtRefNbr
 
@@ -518,9 +518,9 @@ Partial Friend Class frmAuthMaint
                                 .Col = 2
                                 asTransSQL.Vars(lRefInd) = .Text
                                 If lRefInd = 9 Or lRefInd = 10 Or lRefInd = 13 Then
-                                    asTransSQL.VarFormat(lRefInd) = giTRANSTYPE_DATE
+                                    asTransSQL.VarFormat(lRefInd) = TransTypeFormat.mmFormatDate
                                 ElseIf lRefInd = 14 Then
-                                    asTransSQL.VarFormat(lRefInd) = giTRANSTYPE_NUMERIC
+                                    asTransSQL.VarFormat(lRefInd) = TransTypeFormat.mmFormatInt
                                 End If
 
                                 ' Rows 3 and 4 hold no text. The check picture is their only
@@ -543,10 +543,10 @@ Partial Friend Class frmAuthMaint
                         ' already been written into Vars(16) and is replaced here by the notes
                         ' box.
                         .Vars(16) = txtNotes.Text
-                        .VarFormat(16) = giTRANSTYPE_MEMO
+                        .VarFormat(16) = TransTypeFormat.mmFormatLongText
 
                         .GenSQL = True
-                        .Signature = giGEN_SIGNATURE
+                        .Signature = SignatureFormat.mmSigFull
 
                     End With
 
@@ -590,13 +590,13 @@ Partial Friend Class frmAuthMaint
                             asTransSQL.Vars(3) = IIf(Trim(.TextMatrix(lIdx, 0, Nothing)) = vbNullString, Trim(.TextMatrix(lIdx, 1, Nothing)), Trim(.TextMatrix(lIdx, 0, Nothing)))
                             asTransSQL.Vars(4) = mcMisc.PracticeID
                             asTransSQL.Vars(5) = Trim(.TextMatrix(lIdx, 6, Nothing))
-                            asTransSQL.VarFormat(5) = giTRANSTYPE_CODELISTCOMBO
+                            asTransSQL.VarFormat(5) = TransTypeFormat.mmFormatText
 
                             asTransSQL.Vars(6) = Trim(.TextMatrix(lIdx, 4, Nothing))
-                            asTransSQL.VarFormat(6) = giTRANSTYPE_NUMERIC
+                            asTransSQL.VarFormat(6) = TransTypeFormat.mmFormatInt
 
                             asTransSQL.GenSQL = True
-                            asTransSQL.Signature = giGEN_SIGNATURE
+                            asTransSQL.Signature = SignatureFormat.mmSigFull
 
                             miRetvalue = mcMisc.Process(mcODBC.DBTransSingle(yVars, asTransSQL, Nothing))
 
@@ -632,7 +632,7 @@ Partial Friend Class frmAuthMaint
                             asTransSQL.Vars(3) = IIf(Trim(.TextMatrix(lIdx, 0, Nothing)) = vbNullString, Trim(.TextMatrix(lIdx, 1, Nothing)), Trim(.TextMatrix(lIdx, 0, Nothing)))
                             asTransSQL.Vars(4) = mcMisc.PracticeID
                             asTransSQL.GenSQL = True
-                            asTransSQL.Signature = giGEN_SIGNATURE
+                            asTransSQL.Signature = SignatureFormat.mmSigFull
                             miRetvalue = mcMisc.Process(mcODBC.DBTransSingle(yVars, asTransSQL, Nothing))
                             ReDim Preserve aSQL(UBound(aSQL) + 1)
                             aSQL(UBound(aSQL)) = New MITAREXTransTSType
@@ -642,7 +642,7 @@ Partial Friend Class frmAuthMaint
                     End With
 
                     ' This runs only on update and before the batch is executed.
-                    If yAction = giSqlUpdate Then
+                    If yAction = mmSQLUpdate Then
                         'Update Authcode ID on Encounter_Payer and Charges.
                         UpdateEncPayerChgWithAuthCode(sNewKey)
                     End If
@@ -652,7 +652,7 @@ Partial Friend Class frmAuthMaint
                     ' saved key and code become current. After three commit failures, msAuthKey
                     ' and msAuthCode keep their old values.
                     If miRetvalue <> giDB_COMMIT_FAILED Then
-                        mcPlaybook.MMPostMessage(QBCalls.QBCM_PAYERFIN_CHANGED, Me, msPersonID, msInsuredPersonID, msPayerID, msPersonPayerID)
+                        mcPlaybook.MMPostMessage(QBCalls.mmWRAuthAuthNbrChange, Me, msPersonID, msInsuredPersonID, msPayerID, msPersonPayerID)
                         msAuthCode = Trim(txtAuthCode.Text)
                         msAuthKey = sNewKey
                         Exit For

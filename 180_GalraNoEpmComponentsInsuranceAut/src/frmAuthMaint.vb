@@ -112,6 +112,11 @@ Partial Friend Class frmAuthMaint
     Private Const mmSQLInsert As Short = 3
     Private Const mmSQLUpdate As Short = 4
 
+    ' The first control and value slot that DBTransSingle reads (oTrans(1), Vars(1)).
+    Private Const SCreenValue As Short = 1
+    ' DBExecManyTS's insert error (9, a duplicate key): the save is tried again under a new key.
+    Private Const giDB_COMMIT_FAILED As Short = 9
+
     ''' <summary>
     ''' Encounter and units modes are told apart only by these two values, so they must not be made
     ''' equal.

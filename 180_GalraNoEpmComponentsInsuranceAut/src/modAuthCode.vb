@@ -247,7 +247,7 @@ lGetNbrAuthCodePendingAppts_Error:
         ' INS_AuthCodeChange is posted only when Process returns -1. On any other result, or a
         ' reported error, other screens are not told.
         If iRetVal = -1 Then
-            oPlaybook.MMPostMessage(QBCalls.INS_AuthCodeChange, oCaller, sPersonID, sInsuredPersonID, sPayerID, sPersonPayerID)
+            oPlaybook.MMPostMessage(QBCalls.mmWRAuthAuthNbrChange, oCaller, sPersonID, sInsuredPersonID, sPayerID, sPersonPayerID)
         End If
 
 lDeleteAuthCode_Resume:
@@ -294,12 +294,12 @@ lDeleteAuthCode_Error:
             ' Vars follow the VarColumns order. Slot 1 is the id and slot 3 the number, both
             ' written as DB null; slot 2 is the use_rem_enc flag, set to 'N'.
             .Vars(1) = String.Empty
-            .VarFormat(1) = TransTypeFormat.DBNull
+            .VarFormat(1) = TransTypeFormat.mmFormatBlanktoNull
 
             .Vars(2) = "N"
 
             .Vars(3) = String.Empty
-            .VarFormat(3) = TransTypeFormat.DBNull
+            .VarFormat(3) = TransTypeFormat.mmFormatBlanktoNull
             .Signature = -2
             .GenSQL = True
         End With
@@ -339,7 +339,7 @@ lDeleteAuthCode_Error:
         iRetVal = oMisc.Process(oODBC.DBExecManyTS(aAry, False, False))
 
         If iRetVal = -1 Then
-            oPlaybook.MMPostMessage(QBCalls.INS_AuthCodeChange, oCaller, sPersonID, sInsuredPersonID, sPayerID, sPersonPayerID)
+            oPlaybook.MMPostMessage(QBCalls.mmWRAuthAuthNbrChange, oCaller, sPersonID, sInsuredPersonID, sPayerID, sPersonPayerID)
         End If
 lDeleteAuthCodeID_Resume:
         'UPGRADE_NOTE: Object aVars may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'

@@ -57,7 +57,8 @@ namespace GalraNo.Interfaces.RosettaClient
 		FtpServiceRunningIndex,
 		StoppedFtpAgentIndex,
 		FtpServiceStoppedIndex,
-		ImmunizationService
+		ImmunizationService,
+		Default
 	}
 
 	internal enum NodeAction

@@ -12,6 +12,7 @@ using GalraNo.Core;
 using GalraNo.Core.ExceptionHandling;
 using GalraNo.Core.Logging;
 using GalraNo.Interfaces.Common;
+using GalraNo.Interfaces.Common.FTP;
 using GalraNo.Interfaces.Common.Remoting;
 using GalraNo.Interfaces.Common.Remoting.Client;
 using GalraNo.Interfaces.Common.Remoting.Core;

@@ -319,6 +319,9 @@ Public Enum PermPosOperation
     ''' already listed, or it will answer to an existing permission.
     ''' </summary>
     ngPatientPortalRevokeOnlineForm = 986
+    ' Asked before a changed note is closed unsaved (235 SystemForms notes); without it changes
+    ' are dropped on close.
+    ngChartSaveChangesPrompt = 987
 End Enum
 
 ''' <summary>

@@ -165,7 +165,7 @@ Partial Friend Class frmEnterprisePrefs
 		Me.cboClientDefinedLookup = New GalraNo.Epm.Components.UI.MITAREXComboEx
 		Me._lblCD_10 = New System.Windows.Forms.Label
 		Me._vsEntity_2 = New GalraNo.Epm.Components.UI.MITAREXTabPage
-		Me.ctlHelp = New GalraNo.Epm.Components.UI.NGEPMHelp
+		Me.ctlHelp = New GalraNo.Epm.Components.UI.TALBETRAHelp
 		Me.txtFileName = New System.Windows.Forms.TextBox
 		Me.txtAppName = New GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
 		Me._lblStoredProc_4 = New System.Windows.Forms.Label

@@ -143,7 +143,7 @@ Partial Class frmEnterprisePrefs
         '
         Me.ctlHelp.HelpText = Nothing
         Me.ctlHelp.Location = New System.Drawing.Point(8, 48)
-        Me.ctlHelp.Mode = GalraNo.Epm.Components.UI.NGEPMHelpMode.[Default]
+        Me.ctlHelp.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.HelpMode.ngTitleEnabled
         Me.ctlHelp.Name = "ctlHelp"
         Me.ctlHelp.Size = New System.Drawing.Size(465, 184)
         Me.ctlHelp.TabIndex = 173

@@ -50,7 +50,7 @@ Partial Class frmEnterprisePrefs
     Public WithEvents cboClientDefinedLookup As UI.MITAREXComboEx
     Public WithEvents _lblCD_10 As System.Windows.Forms.Label
     Public WithEvents _vsEntity_2 As UI.MITAREXTabPage
-	Friend WithEvents ctlHelp As UI.NGEPMHelp
+	Friend WithEvents ctlHelp As UI.TALBETRAHelp
 	Public WithEvents txtFileName As System.Windows.Forms.TextBox
 #End Region 
 End Class

@@ -68,7 +68,7 @@ Partial Class frmPracticeHoliday
         Me.lblDescription = New System.Windows.Forms.Label
         Me.lblHelpText = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
         Me.linHelpNote = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
-        Me.ctlHelp = New GalraNo.Epm.Components.UI.NGEPMHelp
+        Me.ctlHelp = New GalraNo.Epm.Components.UI.TALBETRAHelp
         Me.fraProcessing.SuspendLayout()
         CType(Me.cboResource, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.cboCategory, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -435,6 +435,6 @@ Partial Class frmPracticeHoliday
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents ctlHelp As UI.NGEPMHelp
+    Friend WithEvents ctlHelp As UI.TALBETRAHelp
 #End Region
 End Class

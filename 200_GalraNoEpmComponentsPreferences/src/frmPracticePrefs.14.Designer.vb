@@ -49,8 +49,8 @@ Partial Class frmPracticePrefs
     Public WithEvents cboBudgetAgency As GalraNo.Epm.Components.UI.MITAREXComboEx
     Public WithEvents Label7 As System.Windows.Forms.Label
     Public WithEvents chkEnableConflictCheckOverride As System.Windows.Forms.CheckBox
-    Friend WithEvents ctlHelpHolidays As GalraNo.Epm.Components.UI.NGEPMHelp
-    Friend WithEvents ctlHelpPaymentProcess As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlHelpHolidays As GalraNo.Epm.Components.UI.TALBETRAHelp
+    Friend WithEvents ctlHelpPaymentProcess As GalraNo.Epm.Components.UI.TALBETRAHelp
     Public WithEvents grpEDILogin As System.Windows.Forms.GroupBox
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents lblEDIPractice As System.Windows.Forms.Label

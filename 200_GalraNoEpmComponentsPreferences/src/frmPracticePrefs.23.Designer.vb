@@ -23,7 +23,7 @@ Partial Class frmPracticePrefs
     Public WithEvents chkReqEncLinkedToBenefitTab As System.Windows.Forms.CheckBox
     Public WithEvents chkReqEncLinkedToFinInfoTab As System.Windows.Forms.CheckBox
     Public WithEvents chkPatRespCalc As System.Windows.Forms.CheckBox
-    Friend WithEvents helpPatResponsibilityNote As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents helpPatResponsibilityNote As GalraNo.Epm.Components.UI.TALBETRAHelp
     Public WithEvents lblConcurAuditLib As System.Windows.Forms.Label
     Public WithEvents cboConcurAuditLib As GalraNo.Epm.Components.UI.MITAREXComboEx
     Public WithEvents cboEValidLocations As GalraNo.Epm.Components.UI.MITAREXComboEx

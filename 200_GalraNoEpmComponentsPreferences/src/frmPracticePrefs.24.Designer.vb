@@ -18,7 +18,7 @@ Partial Class frmPracticePrefs
     Friend WithEvents lblAutoReleaseOption As System.Windows.Forms.Label
     Public WithEvents cboOMAutoReleaseOption As GalraNo.Epm.Components.UI.MITAREXComboEx
     Friend WithEvents lblImizedBillsAcntRcptBottom As System.Windows.Forms.Label
-    Friend WithEvents ctlHelpItemizedBills As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlHelpItemizedBills As GalraNo.Epm.Components.UI.TALBETRAHelp
     Public WithEvents chkBadDebtEncounter As CheckBox
     Public WithEvents _chkCharges_16 As CheckBox
     Public WithEvents chkSingleBaseUnitEncInd As CheckBox
@@ -29,7 +29,7 @@ Partial Class frmPracticePrefs
     Public WithEvents _vsePracPref_38 As UI.MITAREXTabPage
     Friend WithEvents grpBoxNotification As GroupBox
     Public WithEvents chkEnablePatient As CheckBox
-    Friend WithEvents ctlHelpNotification As UI.NGEPMHelp
+    Friend WithEvents ctlHelpNotification As UI.TALBETRAHelp
     Public WithEvents chkDefaultNotification As CheckBox
     Public WithEvents _imgEmail As PictureBox
     Friend WithEvents lvPatientNotification As Controls.Grids.NGListView

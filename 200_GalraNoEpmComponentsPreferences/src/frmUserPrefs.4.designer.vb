@@ -200,7 +200,7 @@ Partial Class frmUserPrefs
         Me.lblUserSwipeMID = New System.Windows.Forms.Label
         Me.txtUserETNoSwipeMID = New GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
         Me.txtUserETSwipeMID = New GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
-        Me.ctlHelpPaymentProcess = New GalraNo.Epm.Components.UI.NGEPMHelp
+        Me.ctlHelpPaymentProcess = New GalraNo.Epm.Components.UI.TALBETRAHelp
         Me.lblUserRegKeyID = New GalraNo.Epm.Components.UI.MITAREXLabel
         Me.txtUserETRegKeyID = New GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx
         Me.lblUserMerchID = New GalraNo.Epm.Components.UI.MITAREXLabel

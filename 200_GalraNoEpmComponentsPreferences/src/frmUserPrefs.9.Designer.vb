@@ -40,6 +40,6 @@ Partial Class frmUserPrefs
     Friend WithEvents lblUserSwipeMID As Windows.Forms.Label
     Public WithEvents txtUserETNoSwipeMID As UI.MITAREXMaskedTextBoxEx
     Public WithEvents txtUserETSwipeMID As UI.MITAREXMaskedTextBoxEx
-    Friend WithEvents ctlHelpPaymentProcess As UI.NGEPMHelp
+    Friend WithEvents ctlHelpPaymentProcess As UI.TALBETRAHelp
     Public WithEvents lblUserRegKeyID As UI.MITAREXLabel
 End Class

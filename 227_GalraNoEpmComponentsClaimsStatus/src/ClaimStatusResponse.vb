@@ -404,7 +404,7 @@ L1:
                 .Vars(14) = msProviderValue
                 .Vars(15) = msST03
                 .Vars(16) = msPatientAccountNbr
-                .Signature = SignatureFormat.Single
+                .Signature = SignatureFormat.mmSigNone
             End With
 
             rc = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -512,13 +512,13 @@ L1:
                     ' 19 columns, and Vars 1 to 19 must stay in this order.
                     .VarColumns = "csc_id, transaction_id,ref_trans_trace_nbr,practice_name,enc_id,payers_claim_nbr,claim_statement_per_start,status_info_effective_date,total_claim_charge_amt,claim_payment_amt,payment_date,payment_method,check_issue_date,check_nbr,billing_type,med_rec_id_nbr, claim_id, text_message, cs_id"
                     .Vars(1) = sClaimTransID
-                    .VarFormat(1) = TransTypeFormat.FixedChar
+                    .VarFormat(1) = TransTypeFormat.mmFormatText
                     .Vars(2) = msTransactionID
-                    .VarFormat(2) = TransTypeFormat.FixedChar
+                    .VarFormat(2) = TransTypeFormat.mmFormatText
                     .Vars(3) = msRefTransTraceNbr
                     .Vars(4) = sPracticeName
                     .Vars(5) = sEncID
-                    .VarFormat(5) = TransTypeFormat.FixedChar
+                    .VarFormat(5) = TransTypeFormat.mmFormatText
                     .Vars(6) = msPayersClaimNbr
                     .Vars(7) = msClaimStatementPerStart
                     If Not String.IsNullOrEmpty(msStatusInfoEffDate) Then
@@ -543,11 +543,11 @@ L1:
                     .Vars(15) = msBillingType
                     .Vars(16) = msMemberIDNbr
                     .Vars(17) = sClaimID
-                    .VarFormat(17) = TransTypeFormat.FixedChar
+                    .VarFormat(17) = TransTypeFormat.mmFormatText
                     .Vars(18) = msTextMessage
                     .Vars(19) = sClaimStatusArchiveID
-                    .VarFormat(19) = TransTypeFormat.FixedChar
-                    .Signature = SignatureFormat.Single
+                    .VarFormat(19) = TransTypeFormat.mmFormatText
+                    .Signature = SignatureFormat.mmSigNone
                 End With
 
                 ' GenSQL keeps the statement text in mcTrans.Sql, which is copied into this slot
@@ -638,9 +638,9 @@ L1:
                                 .VarColumns = "cscd_id, transaction_id,ref_trans_trace_nbr,category_code,code,category_def,location,value,task_id_1,task_id_2,task_id_3,payers_claim_nbr"
 
                                 .Vars(1) = sClaimStatus
-                                .VarFormat(1) = TransTypeFormat.FixedChar
+                                .VarFormat(1) = TransTypeFormat.mmFormatText
                                 .Vars(2) = msTransactionID
-                                .VarFormat(2) = TransTypeFormat.FixedChar
+                                .VarFormat(2) = TransTypeFormat.mmFormatText
                                 .Vars(3) = msRefTransTraceNbr
                                 .Vars(4) = msCategoryCode
                                 .Vars(5) = msCode
@@ -648,14 +648,14 @@ L1:
                                 .Vars(7) = msLocation
                                 .Vars(8) = msValue
                                 .Vars(9) = sTaskID1
-                                .VarFormat(9) = TransTypeFormat.FixedChar
+                                .VarFormat(9) = TransTypeFormat.mmFormatText
                                 .Vars(10) = sTaskID2
-                                .VarFormat(10) = TransTypeFormat.FixedChar
+                                .VarFormat(10) = TransTypeFormat.mmFormatText
                                 .Vars(11) = sTaskID3
-                                .VarFormat(11) = TransTypeFormat.FixedChar
+                                .VarFormat(11) = TransTypeFormat.mmFormatText
                                 .Vars(12) = msPayersClaimNbr
 
-                                .Signature = SignatureFormat.Single
+                                .Signature = SignatureFormat.mmSigNone
                             End With
 
                             mcTrans.GenSQL = True
@@ -674,7 +674,7 @@ L1:
                             ' 51 columns, matched by Vars 1 to 51.
                             .VarColumns = "transaction_id, payer, payer_qualifier, payer_definition, payer_value, requester,requester_qualifier,requester_definition,requester_value,provider,provider_qualifier,provider_definition,provider_value, subscriber, member_id_nbr, employers_id_nbr, social_security_nbr, patient, patient_relationship, dos_file_name, ref_trans_trace_nbr,practice_name,visit_id,payers_claim_nbr,claim_statement_per_start,status_info_effective_date,total_claim_charge_amt,claim_payment_amt,payment_date,payment_method,check_issue_date,check_nbr,billing_type,med_rec_id_nbr, claim_id, category_code,code,category_def,location,value,text_message, patient_account_nbr, service_date, procedure_code, line_item_charge_amt, line_item_payment_amt, quantity, batch_id, claim_status_cat_cd, claim_status_cd, practice_id "
                             .Vars(1) = msTransactionID
-                            .VarFormat(1) = TransTypeFormat.FixedChar
+                            .VarFormat(1) = TransTypeFormat.mmFormatText
                             .Vars(2) = msPayer
                             .Vars(3) = msPayerQualifier
                             .Vars(4) = msPayerDefinition
@@ -698,7 +698,7 @@ L1:
                             .Vars(21) = msRefTransTraceNbr
                             .Vars(22) = sPracticeName
                             .Vars(23) = msEncNbr
-                            .VarFormat(23) = TransTypeFormat.FixedChar
+                            .VarFormat(23) = TransTypeFormat.mmFormatText
                             .Vars(24) = msPayersClaimNbr
                             .Vars(25) = msClaimStatementPerStart
                             .Vars(26) = msStatusInfoEffDate
@@ -711,7 +711,7 @@ L1:
                             .Vars(33) = msBillingType
                             .Vars(34) = msMedRecIDNbr
                             .Vars(35) = sEncID
-                            .VarFormat(35) = TransTypeFormat.FixedChar
+                            .VarFormat(35) = TransTypeFormat.mmFormatText
                             .Vars(36) = msCategoryCode
                             .Vars(37) = msCode
                             .Vars(38) = msCategoryDef
@@ -728,7 +728,7 @@ L1:
                             .Vars(49) = msClaimsStatusCatCode
                             .Vars(50) = msClaimsStatusCode
                             .Vars(51) = msPracticeID
-                            .Signature = SignatureFormat.Single
+                            .Signature = SignatureFormat.mmSigNone
                         End With
 
                         mcTrans.GenSQL = True
@@ -794,9 +794,9 @@ L1:
                             .VarColumns = "cscd_id, transaction_id,ref_trans_trace_nbr,category_code,code,category_def,location,value,task_id_1,task_id_2,task_id_3,payers_claim_nbr"
 
                             .Vars(1) = sClaimStatus
-                            .VarFormat(1) = TransTypeFormat.FixedChar
+                            .VarFormat(1) = TransTypeFormat.mmFormatText
                             .Vars(2) = msTransactionID
-                            .VarFormat(2) = TransTypeFormat.FixedChar
+                            .VarFormat(2) = TransTypeFormat.mmFormatText
                             .Vars(3) = msRefTransTraceNbr
                             .Vars(4) = msCategoryCode
                             .Vars(5) = msCode
@@ -804,14 +804,14 @@ L1:
                             .Vars(7) = msLocation
                             .Vars(8) = msValue
                             .Vars(9) = sTaskID1
-                            .VarFormat(9) = TransTypeFormat.FixedChar
+                            .VarFormat(9) = TransTypeFormat.mmFormatText
                             .Vars(10) = sTaskID2
-                            .VarFormat(10) = TransTypeFormat.FixedChar
+                            .VarFormat(10) = TransTypeFormat.mmFormatText
                             .Vars(11) = sTaskID3
-                            .VarFormat(11) = TransTypeFormat.FixedChar
+                            .VarFormat(11) = TransTypeFormat.mmFormatText
                             .Vars(12) = msPayersClaimNbr
 
-                            .Signature = SignatureFormat.Single
+                            .Signature = SignatureFormat.mmSigNone
                         End With
 
                         mcTrans.GenSQL = True
@@ -837,7 +837,7 @@ L1:
                     ' amounts and quantity, and service_date takes the claim-level service date.
                     .VarColumns = "transaction_id, payer, payer_qualifier, payer_definition, payer_value, requester,requester_qualifier,requester_definition,requester_value,provider,provider_qualifier,provider_definition,provider_value, subscriber, member_id_nbr, employers_id_nbr, social_security_nbr, patient, patient_relationship, dos_file_name, ref_trans_trace_nbr,practice_name,visit_id,payers_claim_nbr,claim_statement_per_start,status_info_effective_date,total_claim_charge_amt,claim_payment_amt,payment_date,payment_method,check_issue_date,check_nbr,billing_type,med_rec_id_nbr, claim_id, category_code,code,category_def,location,value,text_message, patient_account_nbr, service_date, batch_id, claim_status_cat_cd, claim_status_cd, practice_id "
                     .Vars(1) = msTransactionID
-                    .VarFormat(1) = TransTypeFormat.FixedChar
+                    .VarFormat(1) = TransTypeFormat.mmFormatText
                     .Vars(2) = msPayer
                     .Vars(3) = msPayerQualifier
                     .Vars(4) = msPayerDefinition
@@ -860,7 +860,7 @@ L1:
                     .Vars(21) = msRefTransTraceNbr
                     .Vars(22) = sPracticeName
                     .Vars(23) = msEncNbr
-                    .VarFormat(23) = TransTypeFormat.FixedChar
+                    .VarFormat(23) = TransTypeFormat.mmFormatText
                     .Vars(24) = msPayersClaimNbr
                     .Vars(25) = msClaimStatementPerStart
                     .Vars(26) = msStatusInfoEffDate
@@ -873,7 +873,7 @@ L1:
                     .Vars(33) = msBillingType
                     .Vars(34) = msMedRecIDNbr
                     .Vars(35) = sEncID
-                    .VarFormat(35) = TransTypeFormat.FixedChar
+                    .VarFormat(35) = TransTypeFormat.mmFormatText
                     .Vars(36) = msCategoryCode
                     .Vars(37) = msCode
                     .Vars(38) = msCategoryDef
@@ -886,7 +886,7 @@ L1:
                     .Vars(45) = msClaimsStatusCatCode
                     .Vars(46) = msClaimsStatusCode
                     .Vars(47) = msPracticeID
-                    .Signature = SignatureFormat.Single
+                    .Signature = SignatureFormat.mmSigNone
                 End With
 
                 mcTrans.GenSQL = True
@@ -909,13 +909,13 @@ L1:
                         .VarColumns = "practice_id, person_id, note_id, folder_id, encounter_id, description, share_ind, lockout_ind, delete_ind, textdata"
                         .Vars(1) = msPracticeID
                         .Vars(2) = sPatient1
-                        .VarFormat(2) = TransTypeFormat.FixedChar
+                        .VarFormat(2) = TransTypeFormat.mmFormatText
                         ' The note ID reuses the GUID of the last claim data row.
                         .Vars(3) = sClaimStatus
-                        .VarFormat(3) = TransTypeFormat.FixedChar
+                        .VarFormat(3) = TransTypeFormat.mmFormatText
                         .Vars(4) = "NOTES"
                         .Vars(5) = sEncID
-                        .VarFormat(5) = TransTypeFormat.FixedChar
+                        .VarFormat(5) = TransTypeFormat.mmFormatText
                         .Vars(6) = "RTS-Claim Status"
                         .Vars(7) = "N"
                         .Vars(8) = "N"
@@ -928,7 +928,7 @@ L1:
                                      "Claim Payment Amount: " & msClaimPayment & ControlChars.NewLine & _
                                      "Message: " & msTextMessage
 
-                        .Signature = SignatureFormat.Single
+                        .Signature = SignatureFormat.mmSigNone
                     End With
 
                     mcTrans.GenSQL = True

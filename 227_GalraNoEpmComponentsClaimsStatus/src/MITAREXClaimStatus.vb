@@ -35,9 +35,9 @@ Public Class MITAREXClaimStatus
         ' Only an exact "S" selects the S-format report. Any other version, including an unset
         ' one, falls through to the U message when results were requested.
         If mbReportResults AndAlso msReportVersion = "S" Then
-            mcPlaybook.MMPostMessage(QBCalls.mmMsgReportClaimStatusS, Me, msReportID, msReportTypeID, msRPCSTempTable)
+            mcPlaybook.MMPostMessage(QBCalls.mmWRRptClaimStatus4050, Me, msReportID, msReportTypeID, msRPCSTempTable)
         ElseIf mbReportResults Then
-            mcPlaybook.MMPostMessage(QBCalls.mmMsgReportClaimStatusU, Me, msReportID, msReportTypeID, msRPCSTempTable)
+            mcPlaybook.MMPostMessage(QBCalls.mmWRRptClaimStatus, Me, msReportID, msReportTypeID, msRPCSTempTable)
         End If
         DropTempTables()
     End Sub

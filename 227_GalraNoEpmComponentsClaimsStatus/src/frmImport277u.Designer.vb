@@ -45,11 +45,11 @@ Partial Class frmImport277u
         '
         'cmdBrowse
         '
-        Me.cmdBrowse.AlignPictureH = GalraNo.Epm.Components.UI.MITAREXFpBtn.AlignPictureHConstants.CCH_LEFT
-        Me.cmdBrowse.AlignTextH = GalraNo.Epm.Components.UI.MITAREXFpBtn.AlignTextHConstants.CCH_LEFT
+        Me.cmdBrowse.AlignPictureH = GalraNo.Epm.Components.UI.MITAREXFpBtn.AlignPictureHConstants.fpAlignPictureHLeft
+        Me.cmdBrowse.AlignTextH = GalraNo.Epm.Components.UI.MITAREXFpBtn.AlignTextHConstants.fpAlignTextHLeft
         Me.cmdBrowse.BorderShowDefault = False
-        Me.cmdBrowse.ButtonDownEffect = GalraNo.Epm.Components.UI.MITAREXFpBtn.ExStyles.FP_TRANSPARENT
-        Me.cmdBrowse.DrawFocusRect = GalraNo.Epm.Components.UI.MITAREXFpBtn.ExStyles.FP_TRANSPARENT
+        Me.cmdBrowse.ButtonDownEffect = 0
+        Me.cmdBrowse.DrawFocusRect = 0
         Me.cmdBrowse.Image = CType(resources.GetObject("cmdBrowse.Image"), System.Drawing.Image)
         Me.cmdBrowse.Location = New System.Drawing.Point(264, 24)
         Me.cmdBrowse.Name = "cmdBrowse"
@@ -163,7 +163,7 @@ Partial Class frmImport277u
         '
         'tabImportClaimStatusTab
         '
-        Me.tabImportClaimStatusTab.Align = GalraNo.Epm.Components.UI.MITAREXTabControl.AlignConstants.CTA_NONE
+        Me.tabImportClaimStatusTab.Align = 0
         Me.tabImportClaimStatusTab.Alignment = System.Windows.Forms.TabAlignment.Top
         Me.tabImportClaimStatusTab.CurrTab = 0
         Me.tabImportClaimStatusTab.FirstTab = 0
@@ -186,7 +186,7 @@ Partial Class frmImport277u
         'tpGeneral
         '
         Me.tpGeneral.Align = 0
-        Me.tpGeneral.Appearance = GalraNo.Epm.Components.UI.MITAREXTabPage.AppearanceConstants.TCP_FLAT
+        Me.tpGeneral.Appearance = 0
         Me.tpGeneral.Caption = "General"
         Me.tpGeneral.Controls.Add(Me.cmdBrowse)
         Me.tpGeneral.Controls.Add(Me.txtFileName)

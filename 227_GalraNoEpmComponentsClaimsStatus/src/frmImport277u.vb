@@ -10,7 +10,7 @@ Imports GalraNo.Epm.Components.Tasks.Action
 Imports GalraNo.Epm.Components.Claims.X12Converter
 Imports GalraNo.Epm.Components.CommonDialog
 Partial Public Class frmImport277u
-	Inherits Epm.Base.TALBETRABaseForm
+	Inherits Epm.Base.NGEPMBaseForm
 	
 	''' <summary>
 	''' These fields hold the transaction and claim currently being written. Helpers read and change
@@ -666,7 +666,7 @@ ErrorHandler:
                 .Vars(14) = msProviderValue
                 .Vars(15) = msST03
                 .Vars(16) = msPatientAccountNbr
-                .Signature = SignatureFormat.SIG_IGNORE
+                .Signature = SignatureFormat.mmSigNone
             End With
             ts = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
         End If
@@ -823,13 +823,13 @@ ErrorHandler:
                                   "cs_id"
 
                     .Vars(1) = sClaimPayerID
-                    .VarFormat(1) = Odbc.TransTypeFormat.TT_STRING
+                    .VarFormat(1) = Odbc.TransTypeFormat.mmFormatText
                     .Vars(2) = msTransactionID                                          'Transaction_id
-                    .VarFormat(2) = Odbc.TransTypeFormat.TT_STRING
+                    .VarFormat(2) = Odbc.TransTypeFormat.mmFormatText
                     .Vars(3) = msRefTransTraceNbr
                     .Vars(4) = sPracticeName
                     .Vars(5) = sEncounterID
-                    .VarFormat(5) = Odbc.TransTypeFormat.TT_STRING
+                    .VarFormat(5) = Odbc.TransTypeFormat.mmFormatText
                     .Vars(6) = msPayersClaimNbr
                     .Vars(7) = msClaimStatementPerStart
                     .Vars(8) = msStatusInfoEffDate
@@ -842,11 +842,11 @@ ErrorHandler:
                     .Vars(15) = msBillingType
                     .Vars(16) = msMemberIDNbr
                     .Vars(17) = sClaimID
-                    .VarFormat(17) = Odbc.TransTypeFormat.TT_STRING
+                    .VarFormat(17) = Odbc.TransTypeFormat.mmFormatText
                     .Vars(18) = msTextMessage
                     .Vars(19) = sClaimStatusDataID
-                    .VarFormat(19) = Odbc.TransTypeFormat.TT_STRING
-                    .Signature = SignatureFormat.SIG_IGNORE
+                    .VarFormat(19) = Odbc.TransTypeFormat.mmFormatText
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 ' The generated SQL is kept in aa(iCnt) for the batch run after the loop.
                 mcTrans.GenSQL = True
@@ -943,9 +943,9 @@ ErrorHandler:
                                               "task_id_3, " & _
                                               "payers_claim_nbr "
                                 .Vars(1) = sClaimRequestID
-                                .VarFormat(1) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(1) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(2) = msTransactionID                                          'Transaction_id
-                                .VarFormat(2) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(2) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(3) = msRefTransTraceNbr                                    'ref_trans_trace_nbr
                                 .Vars(4) = msCategoryCode
                                 .Vars(5) = msCode
@@ -953,13 +953,13 @@ ErrorHandler:
                                 .Vars(7) = msLocation
                                 .Vars(8) = msValue
                                 .Vars(9) = sClaimsStatusCatTaskID
-                                .VarFormat(9) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(9) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(10) = sClaimsStatusCodeTaskID
-                                .VarFormat(10) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(10) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(11) = sClaimsStatusMsgTaskID
-                                .VarFormat(11) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(11) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(12) = msPayersClaimNbr
-                                .Signature = SignatureFormat.SIG_IGNORE
+                                .Signature = SignatureFormat.mmSigNone
                             End With
                             mcTrans.GenSQL = True
                             ts = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -1020,7 +1020,7 @@ ErrorHandler:
                                           "practice_id"
 
                             .Vars(1) = msTransactionID                                          'Transaction_id
-                            .VarFormat(1) = Odbc.TransTypeFormat.TT_STRING
+                            .VarFormat(1) = Odbc.TransTypeFormat.mmFormatText
                             .Vars(2) = msPayer
                             .Vars(3) = msPayerQualifier
                             .Vars(4) = msPayerDefinition
@@ -1045,7 +1045,7 @@ ErrorHandler:
                             .Vars(21) = msRefTransTraceNbr
                             .Vars(22) = sPracticeName
                             .Vars(23) = sEncNbr
-                            .VarFormat(23) = Odbc.TransTypeFormat.TT_STRING
+                            .VarFormat(23) = Odbc.TransTypeFormat.mmFormatText
                             .Vars(24) = msPayersClaimNbr
                             .Vars(25) = msClaimStatementPerStart
                             .Vars(26) = msStatusInfoEffDate
@@ -1058,7 +1058,7 @@ ErrorHandler:
                             .Vars(33) = msBillingType
                             .Vars(34) = msMedRecIDNbr
                             .Vars(35) = sEncounterID
-                            .VarFormat(35) = Odbc.TransTypeFormat.TT_STRING
+                            .VarFormat(35) = Odbc.TransTypeFormat.mmFormatText
                             .Vars(36) = msCategoryCode
                             .Vars(37) = msCode
                             .Vars(38) = msCategoryDef
@@ -1069,7 +1069,7 @@ ErrorHandler:
                             .Vars(43) = msClaimsStatusCatCode
                             .Vars(44) = msClaimsStatusCode
                             .Vars(45) = sPracticeID
-                            .Signature = SignatureFormat.SIG_IGNORE
+                            .Signature = SignatureFormat.mmSigNone
                         End With
                         mcTrans.GenSQL = True
                         ts = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -1166,9 +1166,9 @@ ErrorHandler:
                                               "task_id_3," & _
                                               "payers_claim_nbr"
                                 .Vars(1) = sClaimRequestID
-                                .VarFormat(1) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(1) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(2) = msTransactionID                                          'Transaction_id
-                                .VarFormat(2) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(2) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(3) = msRefTransTraceNbr                                       'ref_trans_trace_nbr
                                 .Vars(4) = msCategoryCode
                                 .Vars(5) = msCode
@@ -1176,13 +1176,13 @@ ErrorHandler:
                                 .Vars(7) = msLocation
                                 .Vars(8) = msValue
                                 .Vars(9) = sClaimsStatusCatTaskID
-                                .VarFormat(9) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(9) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(10) = sClaimsStatusCodeTaskID
-                                .VarFormat(10) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(10) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(11) = sClaimsStatusMsgTaskID
-                                .VarFormat(11) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(11) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(12) = msPayersClaimNbr
-                                .Signature = SignatureFormat.SIG_IGNORE
+                                .Signature = SignatureFormat.mmSigNone
                             End With
                             mcTrans.GenSQL = True
                             ts = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -1242,7 +1242,7 @@ ErrorHandler:
                                           "practice_id"
 
                             .Vars(1) = msTransactionID                                          'Transaction_id
-                            .VarFormat(1) = Odbc.TransTypeFormat.TT_STRING
+                            .VarFormat(1) = Odbc.TransTypeFormat.mmFormatText
                             .Vars(2) = msPayer
                             .Vars(3) = msPayerQualifier
                             .Vars(4) = msPayerDefinition
@@ -1265,7 +1265,7 @@ ErrorHandler:
                             .Vars(21) = msRefTransTraceNbr
                             .Vars(22) = sPracticeName
                             .Vars(23) = sEncNbr
-                            .VarFormat(23) = Odbc.TransTypeFormat.TT_STRING
+                            .VarFormat(23) = Odbc.TransTypeFormat.mmFormatText
                             .Vars(24) = msPayersClaimNbr
                             .Vars(25) = msClaimStatementPerStart
                             .Vars(26) = msStatusInfoEffDate
@@ -1278,7 +1278,7 @@ ErrorHandler:
                             .Vars(33) = msBillingType
                             .Vars(34) = msMedRecIDNbr
                             .Vars(35) = sEncounterID
-                            .VarFormat(35) = Odbc.TransTypeFormat.TT_STRING
+                            .VarFormat(35) = Odbc.TransTypeFormat.mmFormatText
                             .Vars(36) = msCategoryCode
                             .Vars(37) = msCode
                             .Vars(38) = msCategoryDef
@@ -1290,7 +1290,7 @@ ErrorHandler:
                             .Vars(44) = msClaimsStatusCode
                             .Vars(45) = sPracticeID
 
-                            .Signature = SignatureFormat.SIG_IGNORE
+                            .Signature = SignatureFormat.mmSigNone
                         End With
                         mcTrans.GenSQL = True
                         ts = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -1317,14 +1317,14 @@ ErrorHandler:
                                 "textdata"
                                 .Vars(1) = sPracticeID
                                 .Vars(2) = sPatientID
-                                .VarFormat(2) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(2) = Odbc.TransTypeFormat.mmFormatText
                                 ' This is the same GUID as the cscd_id of the
                                 ' claim_status_claim_data row for this status.
                                 .Vars(3) = sClaimRequestID
-                                .VarFormat(3) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(3) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(4) = "CHART NOTES"
                                 .Vars(5) = sEncounterID
-                                .VarFormat(5) = Odbc.TransTypeFormat.TT_STRING
+                                .VarFormat(5) = Odbc.TransTypeFormat.mmFormatText
                                 .Vars(6) = "277u Import Status"
                                 .Vars(7) = "N"
                                 .Vars(8) = "N"
@@ -1335,7 +1335,7 @@ ErrorHandler:
                                             "Claim Number: " & msPayersClaimNbr & vbCrLf & "Status Category Code: " & msCategoryDef & vbCrLf & _
                                             "Status Code: " & msCodeDef & vbCrLf & "Claim Payment Amount: " & _
                                             msClaimPayment & vbCrLf & "Message: " & msTextMessage
-                                .Signature = SignatureFormat.SIG_IGNORE
+                                .Signature = SignatureFormat.mmSigNone
                             End With
                             mcTrans.GenSQL = True
                             ts = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -1396,7 +1396,7 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        If Not CBool(Me.mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.EnableArchive277File, False)) Then
+        If Not CBool(Me.mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntArchive277Files, False)) Then
 
             GoTo EventExit
         Else
@@ -1464,7 +1464,7 @@ ErrorHandler:
                     .Vars(7) = vbNullString                       'batch_type
                     .Vars(8) = vbNullString                       'claim_count
                     .Vars(9) = Me.msClaimStatus                   'claim_status
-                    .Signature = SignatureFormat.SIG_IGNORE
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 ts = mcMisc.Process(mcODBC.DBTransSingle(aTrans, oTrans, Nothing))
 
@@ -1565,7 +1565,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
 
-        If CStr(Me.mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.EnableArchive277File, False)) <> "Y" Then
+        If CStr(Me.mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntArchive277Files, False)) <> "Y" Then
             GoTo EventExit
         End If
 

@@ -33,19 +33,19 @@ Partial Friend Class frmAMNotes
         ' implement IMM Standards.
         ' Check to see if the module is using the control.
         ' VB Controls
-        SetupCommandButton(cmdOK, "")
-        SetupCommandButton(cmdDelete, "")
-        SetupCommandButton(cmdCancel, "")
-        SetupCommandButton(cmdPutTextHere0, "LEFT")
-        SetupCommandButton(cmdPutTextHere1, "LEFT")
+        MITAREXImages.SetupCommandButton(cmdOK, "")
+        MITAREXImages.SetupCommandButton(cmdDelete, "")
+        MITAREXImages.SetupCommandButton(cmdCancel, "")
+        MITAREXImages.SetupCommandButton(cmdPutTextHere0, "LEFT")
+        MITAREXImages.SetupCommandButton(cmdPutTextHere1, "LEFT")
         Select Case meMode
             Case SystemFormsNoteMode.ngSysFormOpenAlert, _
                  SystemFormsNoteMode.ngSysFormNewAlert
-                SetupImage(imgChart, "ALERT")
+                MITAREXImages.SetupImage(imgChart, "ALERT")
             Case SystemFormsNoteMode.ngSysFormHistory
-                SetupImage(imgChart, "HISTORY")
+                MITAREXImages.SetupImage(imgChart, "HISTORY")
             Case Else
-                SetupImage(imgChart, "NOTES")
+                MITAREXImages.SetupImage(imgChart, "NOTES")
         End Select
         cboUserNote.MaxDropDownLines = 20
 
@@ -121,7 +121,7 @@ Partial Friend Class frmAMNotes
     End Function
 
     Private Sub cboUserNote_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboUserNote.ClickEvent
-        mcEventSettings.UseObject(cboUserNote, EventAction.Click, Nothing)
+        mcEventSettings.UseObject(cboUserNote, EventAction.ngEAClickCombo, Nothing)
         cmdPutTextHere0.Visible = True
         cmdPutTextHere1.Visible = True
 
@@ -324,7 +324,7 @@ Partial Friend Class frmAMNotes
         End If
         With vsPrinter
             .AbortCaption = "Printing " + mcMisc.MessageBoxTitle + " Report"
-            .Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.ngdcOrientPortrait
+            .Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orPortrait
             .Device = oDoc.DefaultPageSettings.PrinterSettings.PrinterName
             .PaperBin = oDoc.DefaultPageSettings.PaperSource.RawKind
 
@@ -349,7 +349,7 @@ Partial Friend Class frmAMNotes
                 .CurrentX = 67
                 .Font = VB6.FontChangeSize(.Font, 10)
                 .CurrentY = 107
-                .TableBorder = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TableBorderSettings.ngdcTableBorderNone
+                .TableBorder = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TableBorderSettings.tbNone
                 .TableSep = "|" + sChar
                 .TextWrap = True
                 'TFS 10389
@@ -540,7 +540,7 @@ Partial Friend Class frmAMNotes
         ' Clinical Solutions needs msDocID and msFolder. With no security object, msPersonID and
         ' msFolder are required. Other products are not checked.
         If mcSecurity IsNot Nothing Then
-            If mcSecurity.ProductID = GalraNo.Shared.Licensing.License.Product.ClinicalSolutions Then
+            If mcSecurity.ProductID = GalraNo.Shared.Licensing.License.Product.ngICS Then
                 If String.IsNullOrEmpty(msDocID) OrElse String.IsNullOrEmpty(msFolder) Then
                     mcMisc.ShowMessageBox("Cannot create new note.  Invalid parameters were received." + vbCrLf + mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
                     Exit Function
@@ -567,7 +567,7 @@ Partial Friend Class frmAMNotes
         OpenChartQuickNote = CNGOERROR_OFFSET + 6
         '01/11/04 Changed to support other products
         If mcSecurity IsNot Nothing Then
-            If mcSecurity.ProductID = GalraNo.Shared.Licensing.License.Product.ClinicalSolutions Then
+            If mcSecurity.ProductID = GalraNo.Shared.Licensing.License.Product.ngICS Then
                 ' VB's = treats Nothing and an empty string as equal, so both fail this check.
                 If msDocID = vbNullString Or msFolder = vbNullString Then
                     mcMisc.ShowMessageBox("Cannot display note.  Invalid parameters were received." + vbCrLf + mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")

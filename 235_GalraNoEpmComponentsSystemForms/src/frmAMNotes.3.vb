@@ -27,8 +27,8 @@ Partial Friend Class frmAMNotes
 		Dim bCanUserEditInfo As Boolean
 		Dim bCanUserDeleteInfo As Boolean
 		' Checked once here. These results only take effect for open ICS notes further down.
-		bCanUserEditInfo = mcSecurity.CheckOperation(PermPosOperation.ngInfoTrackEdit)
-		bCanUserDeleteInfo = mcSecurity.CheckOperation(PermPosOperation.ngInfoTrackDelete)
+		bCanUserEditInfo = mcSecurity.CheckOperation(PermPosOperation.ngICSCreateQuickNotesSecure)
+		bCanUserDeleteInfo = mcSecurity.CheckOperation(PermPosOperation.ngICSDeleteQuickNotesSecure)
 
 		' Loaded first because the History case below reads msSigEventMsg, msSigEventPreMod,
 		' msSigEventPostMod and the created-by fields that this call fills.
@@ -291,9 +291,9 @@ Partial Friend Class frmAMNotes
                         lblInfo3.Text = CStr(mclstHistory.TextMatrix(mclstHistory.ListIndex, 2))
                         ' If column 0 cannot be converted to a date, an error is raised and
                         ' handled at PROC_ERR, which leaves the rest of the form unset.
-                        cDt = Convert.ToDateTime(mcODBC.DBFormat((mclstHistory.TextMatrix(mclstHistory.ListIndex, 0)), TransTypeFormat.DTYPE_DateTime, True))
+                        cDt = Convert.ToDateTime(mcODBC.DBFormat((mclstHistory.TextMatrix(mclstHistory.ListIndex, 0)), TransTypeFormat.MMFormatDateTime, True))
                         lblInfo4.Text = cDt.ToString("MM/dd/yyyy")
-                        lblInfo5.Text = mcODBC.DBFormat((mclstHistory.TextMatrix(mclstHistory.ListIndex, 0)), TransTypeFormat.DTYPE_DCHTime, True)
+                        lblInfo5.Text = mcODBC.DBFormat((mclstHistory.TextMatrix(mclstHistory.ListIndex, 0)), TransTypeFormat.mmFormatDateTimeTime, True)
                     End If
                 End If
                 cmdPrint.Visible = False
@@ -358,8 +358,8 @@ Partial Friend Class frmAMNotes
                     cmdDelete.Enabled = (mbQuickNoteSealed = False)
                     SQL(3)
                 Case SystemFormsNoteMode.ngSysFormOpenICSDocNote, SystemFormsNoteMode.ngSysFormOpenICSPageNote
-                    cmdDelete.Enabled = (mbICSNoteSealed = False) And mcSecurity.CheckOperation(PermPosOperation.ngInfoTrackDelete)
-                    cmdOK.Enabled = mcSecurity.CheckOperation(PermPosOperation.ngInfoTrackEdit)
+                    cmdDelete.Enabled = (mbICSNoteSealed = False) And mcSecurity.CheckOperation(PermPosOperation.ngICSDeleteQuickNotesSecure)
+                    cmdOK.Enabled = mcSecurity.CheckOperation(PermPosOperation.ngICSCreateQuickNotesSecure)
                     SQL(22)
                 ' MCS notes are read-only responses. The title changes only when msFolder equals
                 ' the upper-cased folder constant, so msFolder is expected in upper case.
@@ -407,7 +407,7 @@ Partial Friend Class frmAMNotes
             ' The ICS product lists ICS descriptions. Any other product, or no security object,
             ' lists EPM descriptions.
             If Not mcSecurity Is Nothing Then
-                If mcSecurity.ProductID = GalraNo.Shared.Licensing.License.Product.ngLicProductICS Then
+                If mcSecurity.ProductID = GalraNo.Shared.Licensing.License.Product.ngICS Then
                     .Where = .Where + " AND ics_ind = 'Y' "
                 Else
                     .Where = .Where + " AND epm_ind = 'Y' "
@@ -416,7 +416,7 @@ Partial Friend Class frmAMNotes
                 .Where = .Where + " AND epm_ind = 'Y' "
             End If
 			.OrderBy = "ORDER BY description"
-			.FormatCol(0) = TransTypeFormat.DTYPE_LONG + 10000
+			.FormatCol(0) = TransTypeFormat.mmFormatInt + 10000
 		End With
 
 		Dim istBox As Short
@@ -429,7 +429,7 @@ Partial Friend Class frmAMNotes
             Or meMode = SystemFormsNoteMode.ngSysFormNewEncounterNote _
             Or meMode = SystemFormsNoteMode.ngSysFormNewICSDocNote _
             Or meMode = SystemFormsNoteMode.ngSysFormNewICSPageNote) _
-            AndAlso mcSecurity.CheckOperation(PermPosOperation.ngInfoTrackSealChart) = True Then
+            AndAlso mcSecurity.CheckOperation(PermPosOperation.ngSealChartNotesSecure) = True Then
             chkSeal.Enabled = True
             chkSeal.Visible = True
         ElseIf meMode = SystemFormsNoteMode.ngSysFormOpenAccountNote _
@@ -443,7 +443,7 @@ Partial Friend Class frmAMNotes
             If IsNoteSealed(msPersonID, msNoteID) = True Then
                 chkSeal.CheckState = CheckState.Checked
 
-                If msFolder = "CHART NOTES" And mcSecurity.CheckOperation(PermPosOperation.ngInfoTrackUnseal) = True Then
+                If msFolder = "CHART NOTES" And mcSecurity.CheckOperation(PermPosOperation.ngUnSealChartNotesSecure) = True Then
                     chkSeal.Enabled = True
                     chkSeal.Visible = True
                 Else
@@ -452,7 +452,7 @@ Partial Friend Class frmAMNotes
                 End If
             Else
                 If (meMode = SystemFormsNoteMode.ngSysFormNewChartNote Or meMode = SystemFormsNoteMode.ngSysFormOpenChartNote) Then
-                    If mcSecurity.CheckOperation(PermPosOperation.ngInfoTrackSealChart) = False Then
+                    If mcSecurity.CheckOperation(PermPosOperation.ngSealChartNotesSecure) = False Then
                         chkSeal.Enabled = False
                     End If
                 End If

@@ -52,19 +52,19 @@ Partial Friend Class frmAMNotes
                 End With
                 moTrans(1) = Me.txtSubjectBox
                 moTrans(2) = Me.lblInfo4
-                mcTrans.FormatCol(2) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(2) = TransTypeFormat.mmFormatDate
                 moTrans(3) = Me.lblInfo5
-                mcTrans.FormatCol(3) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(3) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(4) = Me.lblInfo10
-                mcTrans.FormatCol(4) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(4) = TransTypeFormat.mmFormatDate
                 moTrans(5) = Me.lblInfo11
-                mcTrans.FormatCol(5) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(5) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(6) = Me.lblInfo3
                 mcTrans.CodeListFile(6) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(6) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(6) = TransTypeFormat.mmFormatFullName
                 moTrans(7) = Me.lblInfo9
                 mcTrans.CodeListFile(7) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(7) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(7) = TransTypeFormat.mmFormatFullName
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 If mcTrans.Vars(1) = vbNullString Then
                     'Int. Check
@@ -90,8 +90,8 @@ Partial Friend Class frmAMNotes
                     .Vars(3) = msEncounterID 'Blank signifies General Note
                     msCreateDate = mcODBC.DBGetDateTime("FULL")
                     .Vars(4) = msCreateDate
-                    .VarFormat(4) = TransTypeFormat.tdbDisplayDateTimeTZ
-                    .Signature = SignatureFormat.tdbSigYes
+                    .VarFormat(4) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
+                    .Signature = SignatureFormat.mmSigFull
                     .Vars(5) = journalEncounterId
                     .Vars(6) = journalEncounterId
                 End With
@@ -102,7 +102,7 @@ Partial Friend Class frmAMNotes
                     .Columns = "description, textdata"
                     .VarColumns = Nothing
                     .Where = "WHERE practice_id = '" & mcMisc.PracticeID & "' and enc_id = '" & msEncounterID & "' and create_timestamp = " + mcODBC.GetDBConvert("'" + msCreateDate + "'", "timestamp", "YYYY-MM-DD HH24:MI:SS FF3")
-                    .Signature = SignatureFormat.tdbSigNo
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransText(txtNoteEntry, mcTrans))
             Case 6
@@ -114,7 +114,7 @@ Partial Friend Class frmAMNotes
                     .VarColumns = "modify_timestamp_tz"
                     .Where = "WHERE practice_id = '" & mcMisc.PracticeID & "' and enc_id = '" & msEncounterID & "' and create_timestamp = " + mcODBC.GetDBConvert("'" + msCreateDate + "'", "timestamp", "YYYY-MM-DD HH24:MI:SS FF3")
                     moTrans(1) = Me.txtSubjectBox
-                    .Signature = SignatureFormat.tdbSigDeleteUpdate
+                    .Signature = SignatureFormat.mmSigPartial
                     .Vars(1) = journalEncounterId
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
@@ -122,7 +122,7 @@ Partial Friend Class frmAMNotes
                     .Columns = "description, textdata"
                     .Timestamp = Nothing
                     .VarColumns = Nothing
-                    .Signature = SignatureFormat.tdbSigNo
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransText(txtNoteEntry, mcTrans))
             Case 3
@@ -141,19 +141,19 @@ Partial Friend Class frmAMNotes
                 End With
                 moTrans(1) = Me.txtSubjectBox
                 moTrans(2) = Me.lblInfo4
-                mcTrans.FormatCol(2) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(2) = TransTypeFormat.mmFormatDate
                 moTrans(3) = Me.lblInfo5
-                mcTrans.FormatCol(3) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(3) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(4) = Me.lblInfo10
-                mcTrans.FormatCol(4) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(4) = TransTypeFormat.mmFormatDate
                 moTrans(5) = Me.lblInfo11
-                mcTrans.FormatCol(5) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(5) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(6) = Me.lblInfo3
                 mcTrans.CodeListFile(6) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(6) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(6) = TransTypeFormat.mmFormatFullName
                 moTrans(7) = Me.lblInfo9
                 mcTrans.CodeListFile(7) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(7) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(7) = TransTypeFormat.mmFormatFullName
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 If mcTrans.Vars(1) = vbNullString Then
                     'Int. Check
@@ -182,19 +182,19 @@ Partial Friend Class frmAMNotes
                 End With
                 moTrans(1) = Me.txtSubjectBox
                 moTrans(2) = Me.lblInfo4
-                mcTrans.FormatCol(2) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(2) = TransTypeFormat.mmFormatDate
                 moTrans(3) = Me.lblInfo5
-                mcTrans.FormatCol(3) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(3) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(4) = Me.lblInfo10
-                mcTrans.FormatCol(4) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(4) = TransTypeFormat.mmFormatDate
                 moTrans(5) = Me.lblInfo11
-                mcTrans.FormatCol(5) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(5) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(6) = Me.lblInfo3
                 mcTrans.CodeListFile(6) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(6) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(6) = TransTypeFormat.mmFormatFullName
                 moTrans(7) = Me.lblInfo9
                 mcTrans.CodeListFile(7) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(7) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(7) = TransTypeFormat.mmFormatFullName
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 If mcTrans.Vars(1) = vbNullString Then
                     'Int. Check
@@ -220,17 +220,17 @@ Partial Friend Class frmAMNotes
                     .Vars(1) = mcMisc.PracticeID
                     .Vars(2) = msPersonID
                     .Vars(3) = msEncounterID
-                    .VarFormat(3) = TransTypeFormat.tdbCharStar
+                    .VarFormat(3) = TransTypeFormat.mmFormatText
                     msCreateDate = mcODBC.DBGetDateTime("FULL")
                     .Vars(4) = msCreateDate
-                    .VarFormat(4) = TransTypeFormat.tdbDisplayDateTimeTZ
+                    .VarFormat(4) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
                     .Vars(5) = journalEncounterId
                     .Vars(6) = journalEncounterId
                     .Vars(7) = msNoteID
                     .Vars(8) = UCase(msFolder)
                     .Vars(9) = msAppointmentID
-                    .VarFormat(9) = TransTypeFormat.tdbCharStar
-                    .Signature = SignatureFormat.tdbSigYes
+                    .VarFormat(9) = TransTypeFormat.mmFormatText
+                    .Signature = SignatureFormat.mmSigFull
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 With mcTrans 'Setup for UPDATE
@@ -249,7 +249,7 @@ Partial Friend Class frmAMNotes
                     Else
                         .Where = .Where & " and appt_id = '" & msAppointmentID & "' "
                     End If
-                    .Signature = SignatureFormat.tdbSigNo
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransText(txtNoteEntry, mcTrans))
             Case 18, 19
@@ -266,20 +266,20 @@ Partial Friend Class frmAMNotes
                     .Vars(1) = mcMisc.PracticeID
                     .Vars(2) = mcODBC.CreateGUID()
                     .Vars(3) = Nothing 'Blank signifies General Note
-                    .VarFormat(3) = TransTypeFormat.tdbCharStar 'empty is not zero, so the data type should be char *
+                    .VarFormat(3) = TransTypeFormat.mmFormatText 'empty is not zero, so the data type should be char *
                     msCreateDate = mcODBC.DBGetDateTime("FULL")
                     .Vars(4) = msCreateDate
-                    .VarFormat(4) = TransTypeFormat.tdbDisplayDateTimeTZ
+                    .VarFormat(4) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
                     .Vars(5) = journalEncounterId
                     .Vars(6) = journalEncounterId
                     .Vars(7) = msNoteID
                     .Vars(8) = UCase(msFolder)
                     .Vars(9) = msAppointmentID
-                    .VarFormat(9) = TransTypeFormat.tdbCharStar
+                    .VarFormat(9) = TransTypeFormat.mmFormatText
                     .Vars(10) = msDocID
                     .Vars(11) = msPageID
-                    .VarFormat(11) = TransTypeFormat.tdbCharStar
-                    .Signature = SignatureFormat.tdbSigYes
+                    .VarFormat(11) = TransTypeFormat.mmFormatText
+                    .Signature = SignatureFormat.mmSigFull
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 With mcTrans 'Setup for UPDATE
@@ -303,13 +303,13 @@ Partial Friend Class frmAMNotes
                     Else
                         .Where = .Where & " and page_id = '" & msPageID & "' "
                     End If
-                    If mcODBC.DBMS = DBMSList.tdbORA73 Then
+                    If mcODBC.DBMS = DBMSList.ngOracle Then
                         .Where = .Where & " and create_timestamp = TO_TIMESTAMP('" & msCreateDate & "','YYYY-MM-DD HH24:MI:SS FF3') and document_id = '" & msDocID & "'"
                     Else
                         .Where = .Where & " and create_timestamp = '" & msCreateDate & "' and document_id = '" & msDocID & "'"
                     End If
 
-                    .Signature = SignatureFormat.tdbSigNo
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransText(txtNoteEntry, mcTrans))
             Case 20, 21
@@ -327,7 +327,7 @@ Partial Friend Class frmAMNotes
                         .Where = .Where & " and page_id = '" & msPageID & "' "
                     End If
                     moTrans(1) = Me.txtSubjectBox
-                    .Signature = SignatureFormat.tdbSigDeleteUpdate
+                    .Signature = SignatureFormat.mmSigPartial
                     .Vars(1) = journalEncounterId
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
@@ -335,7 +335,7 @@ Partial Friend Class frmAMNotes
                     .Columns = "note, textdata"
                     .Timestamp = Nothing
                     .VarColumns = Nothing
-                    .Signature = SignatureFormat.tdbSigNo
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransText(txtNoteEntry, mcTrans))
             Case 7
@@ -349,19 +349,19 @@ Partial Friend Class frmAMNotes
                     .Where = "WHERE practice_id = '" & mcMisc.PracticeID & "' and note_id = '" & msNoteID & "' and (folder_id = '" & msFolder & "' or folder_id = 'CLINICAL')  and person_id = '" & msPersonID & "'"
                     moTrans(1) = Me.txtSubjectBox
                     .Vars(1) = journalEncounterId
-                    .Signature = SignatureFormat.tdbSigDeleteUpdate
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 With mcTrans 'Setup for UPDATE
                     .Columns = "note, textdata"
                     .Timestamp = Nothing
                     .VarColumns = Nothing
-                    .Signature = SignatureFormat.tdbSigNo
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransText(txtNoteEntry, mcTrans))
             Case 8
                 With Me
-                    .lblInfo3.Text = mcODBC.DBGetCodeFileDesc("mf_user_mstr,first_name,mi,last_name,user_id", mcMisc.User)
+                    .lblInfo3.Text = mcODBC.DBGetCodeFileDesc("mf_user_mstr,first_name,mi,last_name,user_id", mcMisc.User, TransTypeFormat.mmFormatFullName)
                     .lblInfo4.Text = mcODBC.DBGetDateTime("MM/DD/YYYY")
                     If TimeZoneDbHelper.TimeZonesEnabled Then
                         .lblInfo5.Text = mcODBC.DBGetDateTime("TIMETZ")
@@ -381,24 +381,24 @@ Partial Friend Class frmAMNotes
                 End With
                 moTrans(1) = Me.txtSubjectBox
                 moTrans(2) = Me.lblInfo4
-                mcTrans.FormatCol(2) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(2) = TransTypeFormat.mmFormatDate
                 moTrans(3) = Me.lblInfo5
-                mcTrans.FormatCol(3) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(3) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(4) = Me.lblInfo10
-                mcTrans.FormatCol(4) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(4) = TransTypeFormat.mmFormatDate
                 moTrans(5) = Me.lblInfo11
-                mcTrans.FormatCol(5) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(5) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(6) = Me.lblInfo3
                 mcTrans.CodeListFile(6) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(6) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(6) = TransTypeFormat.mmFormatFullName
                 moTrans(7) = Me.lblInfo9
                 mcTrans.CodeListFile(7) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(7) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(7) = TransTypeFormat.mmFormatFullName
                 moTrans(8) = Me.txtNoteEntry
-                mcTrans.FormatCol(8) = TransTypeFormat.tdbText
+                mcTrans.FormatCol(8) = TransTypeFormat.mmFormatText
 
                 moTrans(9) = Me.mmdtExpirationDate
-                mcTrans.FormatCol(9) = TransTypeFormat.tdbDate
+                mcTrans.FormatCol(9) = TransTypeFormat.mmFormatDate
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 If mcTrans.Vars(1) = vbNullString Then
                     'Int. Check
@@ -452,7 +452,7 @@ Partial Friend Class frmAMNotes
                     moTrans(1) = Me.txtSubjectBox
                     moTrans(2) = Me.txtNoteEntry
                     moTrans(3) = Me.mmdtExpirationDate
-                    mcTrans.FormatCol(3) = TransTypeFormat.tdbDate
+                    mcTrans.FormatCol(3) = TransTypeFormat.mmFormatDate
 
                     .Vars(1) = mcMisc.PracticeID
                     .Vars(2) = msAlertID ' Random Unique Global ID
@@ -460,8 +460,8 @@ Partial Friend Class frmAMNotes
                     .Vars(4) = msSourceType
                     msCreateDate = mcODBC.DBGetDateTime("FULL")
                     .Vars(5) = msCreateDate
-                    .VarFormat(5) = TransTypeFormat.tdbDisplayDateTimeTZ
-                    .Signature = SignatureFormat.tdbSigYes
+                    .VarFormat(5) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
+                    .Signature = SignatureFormat.mmSigFull
                     .Vars(6) = journalEncounterId
                     .Vars(7) = journalEncounterId
                 End With
@@ -500,7 +500,7 @@ Partial Friend Class frmAMNotes
                                     moTrans(1) = Me.txtSubjectBox
                                     moTrans(2) = Me.txtNoteEntry
                                     moTrans(3) = Me.mmdtExpirationDate
-                                    mcTrans.FormatCol(3) = TransTypeFormat.tdbDate
+                                    mcTrans.FormatCol(3) = TransTypeFormat.mmFormatDate
                                     .Vars(1) = cboPractices.ListItems(iNum).TagVariant
                                     .Vars(2) = msAlertID 'Random Unique Global ID
                                     .Vars(3) = acctId
@@ -508,11 +508,11 @@ Partial Friend Class frmAMNotes
                                     msCreateDate = mcODBC.DBGetDateTime("FULL")
                                     .Vars(5) = msCreateDate
 
-                                    .VarFormat(5) = TransTypeFormat.tdbDisplayDateTimeTZ
+                                    .VarFormat(5) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
                                     .Vars(6) = msLinkId
                                     .Vars(7) = journalEncounterId
                                     .Vars(8) = journalEncounterId
-                                    .Signature = SignatureFormat.tdbSigYes
+                                    .Signature = SignatureFormat.mmSigFull
                                 End With
                                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                             End If
@@ -545,14 +545,14 @@ Partial Friend Class frmAMNotes
                     moTrans(1) = Me.txtSubjectBox
                     moTrans(2) = Me.txtNoteEntry
                     moTrans(3) = Me.mmdtExpirationDate
-                    mcTrans.FormatCol(3) = TransTypeFormat.tdbDate
-                    .Signature = SignatureFormat.tdbSigDeleteUpdate
+                    mcTrans.FormatCol(3) = TransTypeFormat.mmFormatDate
+                    .Signature = SignatureFormat.mmSigPartial
                     .Vars(1) = journalEncounterId
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
             Case 12
                 With Me
-                    .lblInfo3.Text = mcODBC.DBGetCodeFileDesc("mf_user_mstr,first_name,mi,last_name,user_id", mcMisc.User)
+                    .lblInfo3.Text = mcODBC.DBGetCodeFileDesc("mf_user_mstr,first_name,mi,last_name,user_id", mcMisc.User, TransTypeFormat.mmFormatFullName)
                     .lblInfo4.Text = mcODBC.DBGetDateTime("MM/DD/YYYY")
                     If TimeZoneDbHelper.TimeZonesEnabled Then
                         .lblInfo5.Text = mcODBC.DBGetDateTime("TIMETZ")
@@ -607,19 +607,19 @@ Partial Friend Class frmAMNotes
                 End With
                 moTrans(1) = Me.txtSubjectBox
                 moTrans(2) = Me.lblInfo4
-                mcTrans.FormatCol(2) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(2) = TransTypeFormat.mmFormatDate
                 moTrans(3) = Me.lblInfo5
-                mcTrans.FormatCol(3) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(3) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(4) = Me.lblInfo10
-                mcTrans.FormatCol(4) = TransTypeFormat.tdbDisplayDate
+                mcTrans.FormatCol(4) = TransTypeFormat.mmFormatDate
                 moTrans(5) = Me.lblInfo11
-                mcTrans.FormatCol(5) = TransTypeFormat.tdbDisplayTimeTZ
+                mcTrans.FormatCol(5) = TransTypeFormat.mmFormatDateTimeTimeTZ
                 moTrans(6) = Me.lblInfo3
                 mcTrans.CodeListFile(6) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(6) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(6) = TransTypeFormat.mmFormatFullName
                 moTrans(7) = Me.lblInfo9
                 mcTrans.CodeListFile(7) = "mf_user_mstr,first_name,mi,last_name,user_id"
-                mcTrans.CodeListFileFormat(7) = TransTypeFormat.tdb6DigitFormat
+                mcTrans.CodeListFileFormat(7) = TransTypeFormat.mmFormatFullName
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 If mcTrans.Vars(1) = vbNullString Then
                     'Int. Check
@@ -641,14 +641,14 @@ Partial Friend Class frmAMNotes
                     .Where = "WHERE practice_id = '" & mcMisc.PracticeID & "' and note_id = '" & msNoteID & "' and source_id = '" & msSourceID & "' and source_type = '" & msSourceType & "'"
                     moTrans(1) = Me.txtSubjectBox
                     .Vars(1) = journalEncounterId
-                    .Signature = SignatureFormat.tdbSigDeleteUpdate
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 With mcTrans 'Setup for UPDATE
                     .Columns = "description, textdata"
                     .Timestamp = Nothing
                     .VarColumns = Nothing
-                    .Signature = SignatureFormat.tdbSigNo
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransText(txtNoteEntry, mcTrans))
             Case 15
@@ -667,8 +667,8 @@ Partial Friend Class frmAMNotes
                     .Vars(4) = msSourceType
                     msCreateDate = mcODBC.DBGetDateTime("FULL")
                     .Vars(5) = msCreateDate
-                    .VarFormat(5) = TransTypeFormat.tdbDisplayDateTimeTZ
-                    .Signature = SignatureFormat.tdbSigYes
+                    .VarFormat(5) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
+                    .Signature = SignatureFormat.mmSigFull
                     .Vars(6) = journalEncounterId
                     .Vars(7) = journalEncounterId
                 End With
@@ -679,7 +679,7 @@ Partial Friend Class frmAMNotes
                     .Columns = "description, textdata"
                     .VarColumns = Nothing
                     .Where = "WHERE practice_id = '" & mcMisc.PracticeID & "' and source_id = '" & msSourceID & "' and source_type = '" & msSourceType & "' and create_timestamp = " + mcODBC.GetDBConvert("'" + msCreateDate + "'", "timestamp", "YYYY-MM-DD HH24:MI:SS FF3")
-                    .Signature = SignatureFormat.tdbSigNo
+                    .Signature = SignatureFormat.mmSigNone
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransText(txtNoteEntry, mcTrans))
 

@@ -22,7 +22,7 @@ Partial Friend Class frmAMNotes
     Private Sub MMClipTextLabel(Optional ByRef iCaseNum As Object = Nothing)
 
         ' Labels are clipped only when the form was opened from the patient account.
-        If meSource = SourceApplication.ngEpmPatientAccnt Then
+        If meSource = SourceApplication.ngSourceEPM Then
             lblInfo3.Text = MCMisc.ClipText(lblInfo3.Text, lblInfo3)
             lblInfo9.Text = MCMisc.ClipText(lblInfo9.Text, lblInfo9)
 
@@ -68,7 +68,7 @@ Partial Friend Class frmAMNotes
                     .Where = "where practice_id = '" & MCMisc.PracticeID & "' and alert_id = '" & msAlertID & "'"
                     .Vars(1) = "Y"
                     .Vars(2) = iSrvrDteRefID
-                    .Signature = SignatureFormat.sfAllColumns
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
 
                 iAns = MCMisc.Process(MCODBC.DBTransSingle(moTrans, mcTrans))
@@ -100,14 +100,14 @@ Partial Friend Class frmAMNotes
                     ' separates the document-level note from page notes on the same document.
                     .Where = .Where & "' and page_id is null"
                     .Vars(1) = "Y"
-                    .Signature = SignatureFormat.sfAllColumns
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
 
                 iAns = MCMisc.Process(MCODBC.DBTransSingle(moTrans, mcTrans))
                 If iAns <> -1 Then Exit Sub
                 ' Document notes and page notes post different refresh messages; keep each
                 ' matched to its list.
-                MCPlayBook.MMPostMessage(PostListIcsNoteRefresh)
+                MCPlayBook.MMPostMessage(GalraNo.Epm.Components.Playbook.QBCalls.ngWRRefreshICSDocNotes, Nothing)
 
             Case SystemFormsNoteMode.ngSysFormOpenICSPageNote
                 'page level (not actual page notes)
@@ -123,12 +123,12 @@ Partial Friend Class frmAMNotes
                     .Where = "where practice_id = '" & MCMisc.PracticeID & "' and note_id='" & msNoteID & "' and document_id = '" & msDocID
                     .Where = .Where & "' and page_id = '" & msPageID & "'"
                     .Vars(1) = "Y"
-                    .Signature = SignatureFormat.sfAllColumns
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
 
                 iAns = MCMisc.Process(MCODBC.DBTransSingle(moTrans, mcTrans))
                 If iAns <> -1 Then Exit Sub
-                MCPlayBook.MMPostMessage(PostListIcsNoteSearchRefresh)
+                MCPlayBook.MMPostMessage(GalraNo.Epm.Components.Playbook.QBCalls.ngWRRefreshICSPageNotes, Nothing)
 
             Case SystemFormsNoteMode.ngSysFormOpenChartNote, SystemFormsNoteMode.ngSysFormNewChartNote
 
@@ -142,12 +142,12 @@ Partial Friend Class frmAMNotes
                     .VarColumns = "delete_ind"
                     .Where = "where practice_id = '" & MCMisc.PracticeID & "' and note_id = '" & msNoteID & "' and person_id = '" & msPersonID & "'"
                     .Vars(1) = "Y"
-                    .Signature = SignatureFormat.sfAllColumns
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
 
                 iAns = MCMisc.Process(MCODBC.DBTransSingle(moTrans, mcTrans))
                 If iAns <> -1 Then Exit Sub
-                MCPlayBook.MMPostMessage(PostListNoteRefresh)
+                MCPlayBook.MMPostMessage(GalraNo.Epm.Components.Playbook.QBCalls.mmWRRefreshChartNotes, Nothing)
 
             Case SystemFormsNoteMode.ngSysFormOpenEncounterNote, SystemFormsNoteMode.ngSysFormNewEncounterNote
 
@@ -165,12 +165,12 @@ Partial Friend Class frmAMNotes
                     .Where = "where practice_id = '" & MCMisc.PracticeID & "' and enc_id = '" & msEncounterID & "' and create_timestamp = " & MCODBC.GetDBConvert("'" & msCreateDate & "'", "timestamp", "YYYY-MM-DD HH24:MI:SS FF3")
                     .Vars(1) = "Y"
                     ' Unlike the other note deletes, this signs with the user id only.
-                    .Signature = SignatureFormat.sfUserId
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
 
                 iAns = MCMisc.Process(MCODBC.DBTransSingle(moTrans, mcTrans))
                 If iAns <> -1 Then Exit Sub
-                MCPlayBook.MMPostMessage(PostListEncounterNoteRefresh)
+                MCPlayBook.MMPostMessage(GalraNo.Epm.Components.Playbook.QBCalls.mmWRRefreshEncounterInfo, Nothing)
 
             Case SystemFormsNoteMode.ngSysFormOpenAccountNote, SystemFormsNoteMode.ngSysFormNewAccountNote
 
@@ -185,7 +185,7 @@ Partial Friend Class frmAMNotes
                     .VarColumns = "delete_ind"
                     .Where = "where practice_id = '" & MCMisc.PracticeID & "' and note_id = '" & msNoteID & "'"
                     .Vars(1) = "Y"
-                    .Signature = SignatureFormat.sfAllColumns
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
 
                 iAns = MCMisc.Process(MCODBC.DBTransSingle(moTrans, mcTrans))
@@ -201,7 +201,7 @@ Partial Friend Class frmAMNotes
 
     Private Sub cmdOk_Click(eventSender As Object, eventArgs As EventArgs) Handles cmdOK.Click
 
-        If ValidateData() = False Then Exit Sub
+        If ValidateData(True) = False Then Exit Sub
 
         ' An existing note with no edits closes as Cancel and returns 3006.
         If mbNew = False And mbDirty = False Then
@@ -227,7 +227,7 @@ Partial Friend Class frmAMNotes
                             MCMisc.ShowMessageBox("This note is currently sealed." & vbCrLf & "None of the changes made will be saved to the database.", MsgBoxStyle.Exclamation, "")
                         Else
                             'Check permission again
-                            If chkSeal.Checked = False And MCSecurity.CheckOperation(PermPosOperation.ngSealFolder) Then
+                            If chkSeal.Checked = False And MCSecurity.CheckOperation(PermPosOperation.ngSealChartNotesSecure) Then
                                 UnSealNote(msPersonID, txtSubjectBox.Text, msNoteID)
                                 SQL(7)
                             Else
@@ -332,7 +332,7 @@ Partial Friend Class frmAMNotes
     Private Sub frmAMNotes_Load(eventSender As Object, eventArgs As EventArgs) Handles MyBase.Load
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
-        MCPlayBook.MMStatusMsg(QBStatusLoading)
+        MCPlayBook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusLoading)
         MCMisc.SetFormDefaults(Me)
 
         SetTabOrder()
@@ -355,7 +355,7 @@ Partial Friend Class frmAMNotes
         'show messages if eval is being conducted
         If msSigEvent = Nothing And meMode <> SystemFormsNoteMode.ngSysFormMCSNote Then ValidateData(False)
 
-        MCPlayBook.MMStatusMsg(QBStatusClear)
+        MCPlayBook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady)
         ' Change events raised while loading set mbDirty; clearing it here means only user
         ' edits count as unsaved.
         mbDirty = False
@@ -499,8 +499,8 @@ Partial Friend Class frmAMNotes
             .Table = "sig_events s, user_mstr u "
             .Columns = "sig_msg, pre_mod, post_mod, u.last_name, u.first_name, u.mi, s.create_timestamp, s.create_timestamp, s.create_timestamp_tz"
             .Where = "where s.practice_id = '" & MCMisc.PracticeID & "' and sig_event_id = '" & sSigEventID & "' and s.created_by = u.user_id"
-            .FormatCol(4) = TransTypeFormat.attDateFormat
-            .FormatCol(6) = TransTypeFormat.attTimeFormat
+            .FormatCol(4) = TransTypeFormat.mmFormatDate
+            .FormatCol(6) = TransTypeFormat.mmFormatTimeChar4
         End With
 
         iReturn = MCMisc.Process(MCODBC.DBLoadArray(_rdoQuery, RecArråy, iRecCount, iRecRet))
@@ -513,7 +513,7 @@ Partial Friend Class frmAMNotes
             msSigEventPreMod = Trim(RecArråy(2, 1))
             msSigEventPostMod = Trim(RecArråy(3, 1))
             msSigEventCreatedBy = Trim(RecArråy(4, 1))
-            msSigEventCreateDate = MCODBC.DBFormat(Trim(RecArråy(5, 1)), TransTypeFormat.attTimeStampFormat, True)
+            msSigEventCreateDate = MCODBC.DBFormat(Trim(RecArråy(5, 1)), TransTypeFormat.mmFormatTimeStamp, True)
             msSigEventCreateTime = Trim(RecArråy(6, 1))
 
         End If

@@ -92,7 +92,7 @@ NGEPMLModule_NGEPMModule_Err:
                 .Table = "person"
                 .Columns = "last_name, first_name, middle_name"
                 .Where = "where person_id = '" & SqlText(sPersonID) & "'"
-                .FormatCol(1) = TransTypeFormat.Named
+                .FormatCol(1) = TransTypeFormat.mmFormatFullNameLFM
             End With
 
             iRet = mcMisc.Process(mcODBC.DBLoadArray(mclsTransType, sGrid, lRow, lCol))
@@ -110,7 +110,7 @@ NGEPMLModule_NGEPMModule_Err:
                 .Columns = "last_name, first_name, middle_name"
                 .Where = "where a.acct_id = '" & SqlText(msSourceID) & "' and a.practice_id = '" & SqlText(mcMisc.PracticeID) & "' " & _
                 "and a.guar_id = p.person_id "
-                .FormatCol(1) = TransTypeFormat.Named
+                .FormatCol(1) = TransTypeFormat.mmFormatFullNameLFM
             End With
 
             iRet = mcMisc.Process(mcODBC.DBLoadArray(mclsTransType, sGrid, lRow, lCol))
@@ -166,7 +166,7 @@ NGEPMLModule_NGEPMModule_Err:
             .VarColumns = "lockout_ind, lockout_user_id"
             .Vars(1) = "Y"
             .Vars(2) = mcMisc.User
-            .Signature = SignatureFormat.Blank
+            .Signature = SignatureFormat.mmSigNone
         End With
 
         iRet = mcMisc.Process(mcODBC.DBTransSingle(vVars, mclsTransType))
@@ -254,7 +254,7 @@ NGEPMLModule_NGEPMModule_Err:
                 .Table = "person"
                 .Columns = "last_name, first_name, middle_name"
                 .Where = "where person_id = '" & SqlText(sPersonID) & "'"
-                .FormatCol(1) = TransTypeFormat.Named
+                .FormatCol(1) = TransTypeFormat.mmFormatFullNameLFM
             End With
 
             iRet = mcMisc.Process(mcODBC.DBLoadArray(mclsTransType, sGrid, lRow, lCol))
@@ -272,7 +272,7 @@ NGEPMLModule_NGEPMModule_Err:
                 .Columns = "last_name, first_name, middle_name"
                 .Where = "where a.acct_id = '" & SqlText(msSourceID) & "' and a.practice_id = '" & SqlText(mcMisc.PracticeID) & "' " & _
                 "and a.guar_id = p.person_id "
-                .FormatCol(1) = TransTypeFormat.Named
+                .FormatCol(1) = TransTypeFormat.mmFormatFullNameLFM
             End With
 
             iRet = mcMisc.Process(mcODBC.DBLoadArray(mclsTransType, sGrid, lRow, lCol))
@@ -295,7 +295,7 @@ NGEPMLModule_NGEPMModule_Err:
             .VarColumns = "lockout_ind, lockout_user_id"
             .Vars(1) = "N"
             .Vars(2) = mcMisc.User
-            .Signature = SignatureFormat.Blank
+            .Signature = SignatureFormat.mmSigNone
         End With
 
         iRet = mcMisc.Process(mcODBC.DBTransSingle(vVars, mclsTransType))

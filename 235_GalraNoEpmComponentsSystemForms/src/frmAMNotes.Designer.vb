@@ -30,7 +30,7 @@ Partial Friend Class frmAMNotes
 		Me.lblInfo14 = New System.Windows.Forms.Label()
 		Me.imgChart = New System.Windows.Forms.PictureBox()
 		Me.lblInfo12 = New System.Windows.Forms.Label()
-		Me.NgepmHelpUserNote = New GalraNo.Epm.Components.UI.NGEPMHelp()
+		Me.NgepmHelpUserNote = New GalraNo.Epm.Components.UI.TALBETRAHelp()
 		Me.mmdtExpirationDate = New GalraNo.Epm.Components.UI.MITAREXDateCombo()
 		Me.txtSubjectBox = New GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx()
 		Me.vsPrinter = New GalraNo.Epm.Components.Printer.MITAREXPrintControl()
@@ -451,12 +451,12 @@ Partial Friend Class frmAMNotes
 		'
 		Me.vsPrinter.AutoRtf = False
 		Me.vsPrinter.BackgroundColor = System.Drawing.Color.Empty
-		Me.vsPrinter.Error = GalraNo.Epm.Components.Printer.MITAREXPrintControl.PrinterErrorSettings.pecNoMore
+		Me.vsPrinter.Error = GalraNo.Epm.Components.Printer.MITAREXPrintControl.PrinterErrorSettings.vperNone
 		Me.vsPrinter.Left_Renamed = 0
 		Me.vsPrinter.Location = New System.Drawing.Point(165, 456)
 		Me.vsPrinter.Margin = New System.Windows.Forms.Padding(4)
 		Me.vsPrinter.Name = "vsPrinter"
-		Me.vsPrinter.NavBar = GalraNo.Epm.Components.Printer.MITAREXPrintControl.NavBarSettings.navShowAll
+		Me.vsPrinter.NavBar = GalraNo.Epm.Components.Printer.MITAREXPrintControl.NavBarSettings.vpnbTop
 		Me.vsPrinter.Size = New System.Drawing.Size(42, 32)
 		Me.vsPrinter.TabIndex = 22
 		Me.vsPrinter.Top_Renamed = 0
@@ -470,7 +470,7 @@ Partial Friend Class frmAMNotes
 		Me.cboPractices.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
 		Me.cboPractices.BulkUpdate = False
 		Me.cboPractices.CheckList = True
-		Me.cboPractices.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngDropDownList
+		Me.cboPractices.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
 		Me.cboPractices.Indented = False
 		Me.cboPractices.Location = New System.Drawing.Point(8, 426)
 		Me.cboPractices.MaxDropDownLines = 8
@@ -488,7 +488,7 @@ Partial Friend Class frmAMNotes
 		Me.cboUserNote.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
 		Me.cboUserNote.BulkUpdate = False
 		Me.cboUserNote.CheckList = True
-		Me.cboUserNote.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngDropDownList
+		Me.cboUserNote.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
 		Me.cboUserNote.Indented = False
 		Me.cboUserNote.Location = New System.Drawing.Point(8, 62)
 		Me.cboUserNote.MaxDropDownLines = 8

@@ -72,7 +72,7 @@ Partial Friend Class frmAMNotes
     Public WithEvents lblInfo14 As System.Windows.Forms.Label
     Public WithEvents imgChart As System.Windows.Forms.PictureBox
     Public WithEvents lblInfo12 As System.Windows.Forms.Label
-    Friend WithEvents NgepmHelpUserNote As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents NgepmHelpUserNote As GalraNo.Epm.Components.UI.TALBETRAHelp
     Friend WithEvents chkNonPrintableNote As System.Windows.Forms.CheckBox
 #End Region
 

@@ -74,14 +74,14 @@ Partial Class frmAMPatProv
         Me.lstSearch.AutoKeySearch = False
         Me.lstSearch.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstSearch.CellEditLimit = -1
-        Me.lstSearch.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.VariableCharMode
+        Me.lstSearch.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
         Me.lstSearch.HotTracking = False
         Me.lstSearch.IgnoreSearchEvents = False
         Me.lstSearch.IsSizing = False
         Me.lstSearch.Location = New System.Drawing.Point(68, 116)
         Me.lstSearch.Name = "lstSearch"
         Me.lstSearch.Parent = Me
-        Me.lstSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.VB_RIGHT_JUSTIFY
+        Me.lstSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Right
         Me.lstSearch.ScrollTips = False
         Me.lstSearch.Size = New System.Drawing.Size(194, 69)
         Me.lstSearch.TabIndex = 10
@@ -188,7 +188,7 @@ Partial Class frmAMPatProv
         Me.cboReason.BulkUpdate = False
         Me.cboReason.CalledFromTasking = False
         Me.cboReason.CheckList = False
-        Me.cboReason.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.Simple
+        Me.cboReason.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.SimpleCombo
         Me.cboReason.GrandeItemList = False
         Me.cboReason.Indented = False
         Me.cboReason.Location = New System.Drawing.Point(188, 62)
@@ -209,7 +209,7 @@ Partial Class frmAMPatProv
         Me.cboPreference.BulkUpdate = False
         Me.cboPreference.CalledFromTasking = False
         Me.cboPreference.CheckList = False
-        Me.cboPreference.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.Simple
+        Me.cboPreference.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.SimpleCombo
         Me.cboPreference.GrandeItemList = False
         Me.cboPreference.Indented = False
         Me.cboPreference.Location = New System.Drawing.Point(8, 22)

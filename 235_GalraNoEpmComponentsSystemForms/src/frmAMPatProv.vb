@@ -149,7 +149,7 @@ Partial Friend Class frmAMPatProv
     Private Sub cboPreference_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboPreference.ClickEvent
         If mbLoading Then Exit Sub
 
-        mcEventSettings.UseObject(cboPreference, EventAction.le_action_object_gotfocus)
+        mcEventSettings.UseObject(cboPreference, EventAction.ngEAClickCombo)
     End Sub
 
 	Private Sub cboPreference_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboPreference.CloseUp
@@ -161,7 +161,7 @@ Partial Friend Class frmAMPatProv
         Dim KeyCode As Short = e.KeyCode
 
         If KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboPreference, EventAction.le_action_object_keyDown)
+            mcEventSettings.UseObject(cboPreference, EventAction.ngEADownArrowCombo)
         End If
 
     End Sub
@@ -178,7 +178,7 @@ Partial Friend Class frmAMPatProv
     End Sub
 
     Private Sub cboReason_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboReason.ClickEvent
-        mcEventSettings.UseObject(cboReason, EventAction.le_action_object_gotfocus)
+        mcEventSettings.UseObject(cboReason, EventAction.ngEAClickCombo)
     End Sub
 
 	Private Sub cboReason_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboReason.CloseUp
@@ -191,7 +191,7 @@ Partial Friend Class frmAMPatProv
         Dim KeyCode As Short = e.KeyCode
 
         If KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboReason, EventAction.le_action_object_keyDown)
+            mcEventSettings.UseObject(cboReason, EventAction.ngEADownArrowCombo)
         End If
 
     End Sub
@@ -286,13 +286,13 @@ Partial Friend Class frmAMPatProv
                 .Where = .Where & "and person_id = '" & msPersonID & "' " & _
                                   "and ud_pat_prov_nbr = " & mcMisc.StringParse(Me.cboPreference.ListItems.Item(Me.cboPreference.ListIndex).TagVariant, vbTab, 1, 1) & " " & _
                                   "and (" & _
-                                  "('" & mcODBC.DBFormat(txtEffDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' >= eff_date and '" & mcODBC.DBFormat(txtEffDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' <= exp_date) or " & _
-                                  "('" & mcODBC.DBFormat(txtExpDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' >= eff_date and '" & mcODBC.DBFormat(txtExpDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' <= exp_date) or " & _
+                                  "('" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' >= eff_date and '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' <= exp_date) or " & _
+                                  "('" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "' >= eff_date and '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "' <= exp_date) or " & _
                                   "(" & mcODBC.GetDBIsBlankOrNull("eff_date") & " and " & mcODBC.GetDBIsBlankOrNull("exp_date") & " ) or " & _
-                                  "(eff_date between '" & mcODBC.DBFormat(txtEffDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' and '" & mcODBC.DBFormat(txtExpDate.Text, CLng(le_trans_format.le_DateTime_format)) & "') or " & _
-                                  "(exp_date between '" & mcODBC.DBFormat(txtEffDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' and '" & mcODBC.DBFormat(txtExpDate.Text, CLng(le_trans_format.le_DateTime_format)) & "') or " & _
-                                  "(eff_date <= '" & mcODBC.DBFormat(txtEffDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' and " & mcODBC.GetDBIsBlankOrNull("exp_date") & ") or " & _
-                                  "(exp_date >= '" & mcODBC.DBFormat(txtExpDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' and " & mcODBC.GetDBIsBlankOrNull("eff_date") & ") )"
+                                  "(eff_date between '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' and '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "') or " & _
+                                  "(exp_date between '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' and '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "') or " & _
+                                  "(eff_date <= '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' and " & mcODBC.GetDBIsBlankOrNull("exp_date") & ") or " & _
+                                  "(exp_date >= '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "' and " & mcODBC.GetDBIsBlankOrNull("eff_date") & ") )"
 			End If
 			
 			' Only an effective date: the entered range runs open-ended forward, so any row that
@@ -312,10 +312,10 @@ Partial Friend Class frmAMPatProv
                 .Where = .Where & "and person_id = '" & msPersonID & "' " & _
                                   "and ud_pat_prov_nbr = " & mcMisc.StringParse(Me.cboPreference.ListItems.Item(Me.cboPreference.ListIndex).TagVariant, vbTab, 1, 1) & " " & _
                                   "and (" & _
-                                  "('" & mcODBC.DBFormat(txtEffDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' between eff_date and exp_date) or " & _
+                                  "('" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' between eff_date and exp_date) or " & _
                                   "(" & mcODBC.GetDBIsBlankOrNull("eff_date") & " and " & mcODBC.GetDBIsBlankOrNull("exp_date") & ") or " & _
                                   "(" & mcODBC.GetDBIsNotBlankOrNull("eff_date") & " and " & mcODBC.GetDBIsBlankOrNull("exp_date") & ") or " & _
-                                  "('" & mcODBC.DBFormat(txtEffDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' <= exp_date) )"
+                                  "('" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' <= exp_date) )"
 			End If
 			
 			' Only an expiration date: the entered range runs open-ended backward, so any row that
@@ -334,10 +334,10 @@ Partial Friend Class frmAMPatProv
                 .Where = .Where & "and person_id = '" & msPersonID & "' " & _
                                   "and ud_pat_prov_nbr = " & mcMisc.StringParse(Me.cboPreference.ListItems.Item(Me.cboPreference.ListIndex).TagVariant, vbTab, 1, 1) & " " & _
                                   "and (" & _
-                                  "('" & mcODBC.DBFormat(txtExpDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' between eff_date and exp_date) or " & _
+                                  "('" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "' between eff_date and exp_date) or " & _
                                   "(" & mcODBC.GetDBIsBlankOrNull("eff_date") & " and " & mcODBC.GetDBIsBlankOrNull("exp_date") & ") or " & _
                                   "(" & mcODBC.GetDBIsBlankOrNull("eff_date") & " and " & mcODBC.GetDBIsNotBlankOrNull("exp_date") & ") or " & _
-                                  "('" & mcODBC.DBFormat(txtExpDate.Text, CLng(le_trans_format.le_DateTime_format)) & "' >= eff_date) )"
+                                  "('" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "' >= eff_date) )"
 			End If
 			
 			' No dates: the entry covers all time, so any other row with the same preference
@@ -396,7 +396,7 @@ MMCheckOverlappingDates_Error:
         If Len(txtEffDate.RawData) > 0 And Len(txtExpDate.RawData) > 0 Then
             ' This compares the DB-formatted strings, not dates, so the order holds only while
             ' le_DateTime_format sorts the same way the dates do.
-            If mcODBC.DBFormat(txtEffDate.Text, CLng(le_trans_format.le_DateTime_format)) > mcODBC.DBFormat(txtExpDate.Text, CLng(le_trans_format.le_DateTime_format)) Then
+            If mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) > mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) Then
                 mcMisc.ShowMessageBox("The effective date must be less than or equal to the expiration date.")
                 txtEffDate.Focus()
                 Exit Sub
@@ -410,7 +410,7 @@ MMCheckOverlappingDates_Error:
         End If
 
         'UPGRADE_WARNING: Couldn't resolve default property of object mcPlaybook.MMPostMessage(QBTest.Message). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-        mcPlaybook.MMPostMessage(PBMessages.QBllUpdateProvidersByPerson, vbNullString, (msPersonID))
+        mcPlaybook.MMPostMessage(GalraNo.Epm.Components.Playbook.QBCalls.mmWRRefreshProviderPayer, vbNullString, (msPersonID))
         ' mbDirty is cleared before Close so FormClosing does not ask to save again and call back
         ' into this handler.
         mbDirty = False
@@ -584,7 +584,7 @@ MMCheckOverlappingDates_Error:
 		
 		Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 		'UPGRADE_WARNING: Couldn't resolve default property of object mcPlaybook.MMStatusMsg(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-		Call mcPlaybook.MMStatusMsg(PBMessages.StatusMsgInfo)
+		Call mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusLoading)
 		mbLoading = True
 		
         Call SetTabOrder()
@@ -629,7 +629,7 @@ MMCheckOverlappingDates_Error:
 		
 		miStatus = 3006
 		'UPGRADE_WARNING: Couldn't resolve default property of object mcPlaybook.MMStatusMsg(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-		Call mcPlaybook.MMStatusMsg(PBMessages.StatusMsgClear)
+		Call mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady)
 		
 		Cursor.Current = System.Windows.Forms.Cursors.Default
 	End Sub
@@ -801,9 +801,9 @@ MMCheckOverlappingDates_Error:
                     .Vars(5) = CStr(timezoneId)
                     .Vars(6) = CStr(timezoneId)
                     .Signature = -2
-                    .FormatCol(1) = le_trans_format.le_CODE_DESC_format
-                    .FormatCol(2) = le_trans_format.le_DateTime_format
-                    .FormatCol(3) = le_trans_format.le_DateTime_format
+                    .FormatCol(1) = TransTypeFormat.mmFormatText
+                    .FormatCol(2) = TransTypeFormat.mmFormatDate
+                    .FormatCol(3) = TransTypeFormat.mmFormatDate
                 End With
 
                 lResult = mcMisc.Process(mcODBC.DBTransSingle(lArrayVars, Trans, Nothing))
@@ -826,9 +826,9 @@ MMCheckOverlappingDates_Error:
                     lArrayVars(2) = Me.txtEffDate
                     lArrayVars(3) = Me.txtExpDate
                     lArrayVars(4) = Me.cboPreference
-                    .FormatCol(1) = le_trans_format.le_CODE_DESC_format
-                    .FormatCol(2) = le_trans_format.le_DateTime_format
-                    .FormatCol(3) = le_trans_format.le_DateTime_format
+                    .FormatCol(1) = TransTypeFormat.mmFormatText
+                    .FormatCol(2) = TransTypeFormat.mmFormatDate
+                    .FormatCol(3) = TransTypeFormat.mmFormatDate
                     .Signature = -1
                 End With
 
@@ -851,8 +851,8 @@ MMCheckOverlappingDates_Error:
                     lArrayVars(3) = Me.txtEffDate
                     lArrayVars(4) = Me.txtExpDate
                     lArrayVars(5) = Me.cboReason
-                    .FormatCol(3) = le_trans_format.le_DateTime_format
-                    .FormatCol(4) = le_trans_format.le_DateTime_format
+                    .FormatCol(3) = TransTypeFormat.mmFormatDate
+                    .FormatCol(4) = TransTypeFormat.mmFormatDate
                 End With
 
                 ' Vars(1) receives ncp.provider_id. The text then shown in txtProvider comes from

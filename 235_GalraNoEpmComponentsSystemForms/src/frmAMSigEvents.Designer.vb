@@ -38,7 +38,7 @@ Partial Friend Class frmAMSigEvents
         Me.lstSigEventsAdmin.IgnoreSearchEvents = False
         Me.lstSigEventsAdmin.Location = New System.Drawing.Point(8, 24)
         Me.lstSigEventsAdmin.Name = "lstSigEventsAdmin"
-        Me.lstSigEventsAdmin.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.ngMMLBPics
+        Me.lstSigEventsAdmin.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.LeftTop
         Me.lstSigEventsAdmin.Size = New System.Drawing.Size(419, 190)
         Me.lstSigEventsAdmin.TabIndex = 0
         '

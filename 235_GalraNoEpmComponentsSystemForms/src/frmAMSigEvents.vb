@@ -161,7 +161,7 @@ EventErr:
             End If
             sSQL = sSQL & ", '" & IIf(mclstSigEventsAdmin.Checked(lctr), "Y", "N") & "')"
             imaTransTSQ(ctr).Sql = sSQL
-            imaTransTSQ(ctr).Signature = SignatureFormat.ngSigOmit
+            imaTransTSQ(ctr).Signature = SignatureFormat.mmSigNone
         Next lctr
 
         iTransCnt = mcODBC.DBExecManyTS(imaTransTSQ, False, False)
@@ -208,7 +208,7 @@ EventErr:
                 ' SysSigEventPractices permission. The same check decides below whether system
                 ' events are listed.
                 .Where = "where practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' or practice_id = '#EN' "
-                If mcSecurity.CheckOperation(PermPosOperation.SysSigEventPractices) Then
+                If mcSecurity.CheckOperation(PermPosOperation.ngSigEventsPreferencesSecure) Then
                     .Where = .Where & " or practice_id = '#SY'"
                 End If
             End If
@@ -243,7 +243,7 @@ EventErr:
                                     lOnCount = lOnCount + 1
                                 End If
                             Else
-                                If mcSecurity.CheckOperation(PermPosOperation.SysSigEventPractices) Then
+                                If mcSecurity.CheckOperation(PermPosOperation.ngSigEventsPreferencesSecure) Then
                                     .AddItem(ctr - 1 & vbTab & vbTab & mcSigEvents.EventMessages(ctr - 1) & vbTab & "System Level", ctr)
                                     If meMode = SystemFormsSigEventMode.ngSysFormSystemLevelOnly Then
                                         .Checked(lOnCount - 1) = True
@@ -309,8 +309,8 @@ EventErr:
 
             ' Sorting happens after the saved flags are applied. Later steps find rows by sig
             ' id, not position, so the new order does not affect them.
-            .SortDependents(-1, 3, , True, "")
-            .SortDependents(-1, 2, , True, "")
+            .SortDependents(-1, 3, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending, True, "")
+            .SortDependents(-1, 2, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending, True, "")
 
             'GRAY AND DISABLED PLAYBOOK
             For ctr = 0 To mclstSigEventsAdmin.ListCount - 1

@@ -229,9 +229,9 @@ SysInfoErr:
 
         Me.BackgroundImage = Images.MITAREXImages.LoadImageBitmap(188)
         ' Any product other than ICS or Dashboard gets the EPM logo.
-        If mcSecurity.ProductID = Product.ICS Then
+        If mcSecurity.ProductID = Product.ngICS Then
             Images.MITAREXImages.SetupImage(imgLogo, "ABOUTICS")
-        ElseIf mcSecurity.ProductID = Product.DASHBOARD Then
+        ElseIf mcSecurity.ProductID = Product.ngDashboard Then
             Images.MITAREXImages.SetupImage(imgLogo, "ABOUTDASH")
         Else
             Images.MITAREXImages.SetupImage(imgLogo, "ABOUTEPM")
@@ -240,9 +240,9 @@ SysInfoErr:
         cmdClose.ImageHover = Images.MITAREXImages.LoadImageBitmap(676)
 
         ' Only ICS and Dashboard change the title; otherwise the designer title stays.
-        If mcSecurity.ProductID = Product.ICS Then
+        If mcSecurity.ProductID = Product.ngICS Then
             Me.Text = "About GalraNo ICS"
-        ElseIf mcSecurity.ProductID = Product.DASHBOARD Then
+        ElseIf mcSecurity.ProductID = Product.ngDashboard Then
             Me.Text = "About GalraNo Dashboard"
         End If
     End Sub
@@ -357,7 +357,7 @@ SysInfoErr:
     ''' </summary>
     Public Sub CCOWProcessMessage(ByRef MsgID As QBCalls, ByRef objCaller As Object, ParamArray avParms() As Object)
         Select Case MsgID
-            Case QBCalls.MsgID_EPM_SHUTDOWN
+            Case QBCalls.mmWRClose
                 Me.Close()
         End Select
     End Sub

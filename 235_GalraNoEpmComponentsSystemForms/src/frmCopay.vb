@@ -153,7 +153,7 @@ Friend Class frmCopay
                     SQL("DELETE PAYER")
 
             End Select
-            miReturn = SystemFormsReturn.ngSysFormReturnOK
+            miReturn = 3011
             Me.Close()
 
         End If
@@ -193,7 +193,7 @@ Friend Class frmCopay
                         SQL("UPDATE PAYER")
 
                 End Select
-                miReturn = SystemFormsReturn.ngSysFormReturnOK
+                miReturn = 3011
                 mbDirty = False
 
                 Me.Close()
@@ -209,7 +209,7 @@ Friend Class frmCopay
 
         Cursor.Current = Cursors.WaitCursor
 
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.SetMsg, Nothing) 'clear any old messages
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing) 'clear any old messages
         ' Filling the controls fires their TextChanged and CheckStateChanged handlers, which set
         ' mbDirty. The flag is therefore cleared only after InitData.
         mbLoading = True
@@ -218,7 +218,7 @@ Friend Class frmCopay
         FormUseObjects()
         InitData()
         SetFormCaption()
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.StatusBarMsg, Nothing)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing)
         mbDirty = False
         mbLoading = False
         Cursor.Current = Cursors.Default
@@ -440,7 +440,7 @@ Friend Class frmCopay
                 End With
                 ' Column 0 is the description shown in the list. Column 1, specialty_code, is what
                 ' gets stored and matched.
-                MSSQL.Formatcol(0) = GalraNo.Epm.Components.Odbc.TransTypeFormat.TEXTCASE
+                MSSQL.Formatcol(0) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText
                 iReply = mcMisc.Process(mcODBC.DBTransMulti(cboSpecialty, MSSQL, iArrayCols, lRowCount))
                 SQL = (iReply = -1)
 
@@ -471,7 +471,7 @@ Friend Class frmCopay
                     .Columns = "description, specialty_code"
                     .OrderBy = "ORDER BY description"
                 End With
-                MSSQL.Formatcol(0) = GalraNo.Epm.Components.Odbc.TransTypeFormat.TEXTCASE
+                MSSQL.Formatcol(0) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText
                 iReply = mcMisc.Process(mcODBC.DBTransMulti(cboSpecialty, MSSQL, iArrayCols, lRowCount))
                 SQL = (iReply = -1)
 
@@ -496,7 +496,7 @@ Friend Class frmCopay
                     .Columns = "description, copay_amt "
                     ' FormatCol is zero-based against Columns, so index 1 is copay_amt. The
                     ' controls in vArray start at 1, so txtCoPayAmt is vArray(2).
-                    .FormatCol(1) = GalraNo.Epm.Components.Odbc.TransTypeFormat.DECIMAL2
+                    .FormatCol(1) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatMoneyNoDollarSign
                 End With
                 vArray = New Object(2) {}
                 vArray(1) = txtDescription
@@ -551,7 +551,7 @@ Friend Class frmCopay
                     ' Filtered by both ids, so a copay id belonging to another payer loads
                     ' nothing.
                     .Where = "WHERE payer_copay_id = '" & Replace(msPayerCopayID, "'", "''") & "' and payer_id = '" & Replace(msPayerID, "'", "''") & "' "
-                    .FormatCol(1) = GalraNo.Epm.Components.Odbc.TransTypeFormat.DECIMAL2
+                    .FormatCol(1) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatMoneyNoDollarSign
                 End With
                 ' The third slot receives allow_override_ind. Only the payer modes read it, and
                 ' only they show the checkbox.
@@ -625,7 +625,7 @@ Friend Class frmCopay
                     .Sql = .Sql & " '" & mcODBC.DBCheckSingleQuotes(txtDescription.Text) & "', " & txtCoPayAmt.Value & ",'Y') "
                     ' allow_override_ind is always 'Y' at the person level. The checkbox is hidden
                     ' in both insurance maintenance modes.
-                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.TYPETR_Optional
+                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
                 End With
 
                 'The following loop will add the selected specialties.
@@ -637,7 +637,7 @@ Friend Class frmCopay
                             .Init()
                             .Sql = "INSERT into person_payer_copay_specialty (person_payer_copay_id, specialty_code) "
                             .Sql = .Sql & " VALUES('" & sGUID.ToString() & "', '" & Replace(mcMisc.MMGetCurrentComboValue(cboSpecialty, 1, iRow) & "", "'", "''") & "') "
-                            .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.TYPETR_Optional
+                            .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
                             ' Stops once the array is full, so a selection that grew after
                             ' counting cannot write past nRows.
                             If lCounter = nRows Then Exit For
@@ -661,7 +661,7 @@ Friend Class frmCopay
                     .Sql = "INSERT into payer_copay(payer_copay_id, payer_id, description, copay_amt, allow_override_ind) "
                     .Sql = .Sql & " VALUES('" & sGUID.ToString() & "', '" & Replace(msPayerID, "'", "''") & "', '" & mcODBC.DBCheckSingleQuotes(txtDescription.Text) & "', " & txtCoPayAmt.Value & " "
                     .Sql = .Sql & ",'" & IIf(chkAllowOverride.CheckState = CheckState.Checked, "Y", "N") & "') "
-                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.TYPETR_Optional
+                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
                 End With
 
                 'cycle through the list and export all selected items to the table grid
@@ -677,7 +677,7 @@ Friend Class frmCopay
                                     .Init()
                                     .Sql = "INSERT into payer_copay_specialty (payer_copay_id, specialty_code) "
                                     .Sql = .Sql & " VALUES('" & sGUID.ToString() & "', '" & Replace(mcMisc.MMGetCurrentComboValue(cboSpecialty, 1, iRow) & "", "'", "''") & "') "
-                                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.TYPETR_Optional
+                                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
 
                                 End With
                                 Exit For
@@ -712,7 +712,7 @@ Friend Class frmCopay
                         "copay_amt = " & txtCoPayAmt.Value & " "
 
                     .Sql = .Sql & "WHERE person_payer_copay_id = '" & Replace(msPersonPayerCopayID, "'", "''") & "' "
-                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.TYPETR_Optional
+                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
                 End With
 
                 ' Specialty rows are replaced only when the combo was clicked. Otherwise the
@@ -732,7 +732,7 @@ Friend Class frmCopay
                                 .Init()
                                 .Sql = "INSERT into person_payer_copay_specialty (person_payer_copay_id, specialty_code) "
                                 .Sql = .Sql & " VALUES('" & Replace(msPersonPayerCopayID, "'", "''") & "', '" & Replace(mcMisc.MMGetCurrentComboValue(cboSpecialty, 1, iRow) & "", "'", "''") & "') "
-                                .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.TYPETR_Optional
+                                .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
                                 If lCounter = nRows Then Exit For
                             End With
                         End If
@@ -761,7 +761,7 @@ Friend Class frmCopay
                         "copay_amt = " & txtCoPayAmt.Value & " "
                     .Sql = .Sql & ", allow_override_ind = '" & IIf(chkAllowOverride.CheckState = CheckState.Checked, "Y", "N") & "' "
                     .Sql = .Sql & "WHERE payer_copay_id = '" & Replace(msPayerCopayID, "'", "''") & "' "
-                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.TYPETR_Optional
+                    .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
                 End With
 
                 If mbSpecDirtyFlag = True Then
@@ -779,7 +779,7 @@ Friend Class frmCopay
                                 .Init()
                                 .Sql = "INSERT into payer_copay_specialty (payer_copay_id, specialty_code) "
                                 .Sql = .Sql & " VALUES('" & Replace(msPayerCopayID, "'", "''") & "', '" & Replace(mcMisc.MMGetCurrentComboValue(cboSpecialty, 1, iRow) & "", "'", "''") & "') "
-                                .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.TYPETR_Optional
+                                .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
                                 If lCounter = nRows Then Exit For
                             End With
                         End If

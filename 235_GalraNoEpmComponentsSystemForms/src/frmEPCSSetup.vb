@@ -84,7 +84,7 @@ Partial Friend Class frmEPCSSetup
 
     Private Sub frmEPCSSetup_Load(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles MyBase.Load
         Cursor.Current = Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.DEFAULT_MSG, Nothing)
+        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.mmStatusLoading, Nothing)
 
         'Default setup
         SetTabOrder()
@@ -108,7 +108,7 @@ Partial Friend Class frmEPCSSetup
         mbDirty = False
         mbLoad = False
         miStatus = 0
-        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.READY, Nothing)
+        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.mmStatusReady, Nothing)
         Cursor.Current = Cursors.Default
     End Sub
 

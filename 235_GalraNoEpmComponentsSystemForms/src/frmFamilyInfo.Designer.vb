@@ -96,7 +96,7 @@ Partial Class frmFamilyInfo
         Me.lstSlidingFees.AutoKeySearch = False
         Me.lstSlidingFees.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstSlidingFees.CellEditLimit = 0
-        Me.lstSlidingFees.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.Alpha
+        Me.lstSlidingFees.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.OneCharacter
         Me.lstSlidingFees.HotTracking = False
         Me.lstSlidingFees.IgnoreSearchEvents = False
         Me.lstSlidingFees.IsSizing = False

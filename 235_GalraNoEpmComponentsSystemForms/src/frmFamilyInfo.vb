@@ -176,7 +176,7 @@ Friend Class frmFamilyInfo
         ' Without changes, OK behaves as Cancel and returns 3006.
         If Not mbDirty Then 'Unless changes have been made...
             Call cmdCancel_Click(cmdCancel, New System.EventArgs()) 'close form & return to list
-        ElseIf mcODBC.DBFormat(txtEffectiveDate.CtlText, TransTypeFormat.ngTypDate, False) > mcODBC.DBFormat(txtExpirationDate.CtlText, TransTypeFormat.ngTypDate, False) Then
+        ElseIf mcODBC.DBFormat(txtEffectiveDate.CtlText, TransTypeFormat.mmFormatDate, False) > mcODBC.DBFormat(txtExpirationDate.CtlText, TransTypeFormat.mmFormatDate, False) Then
             Call mcMisc.ShowMessageBox("The effective date must be less than the expiration date.", MsgBoxStyle.Information, "")
             txtEffectiveDate.Focus()
         ElseIf MMCheckOverlappingDates() Then
@@ -229,12 +229,12 @@ Friend Class frmFamilyInfo
             .Where = "where practice_id = '" & SqlText(mcMisc.PracticeID) & "' and person_id = '" & _
              SqlText(msHOHPersonID) & "' " & _
              " and (('" & _
-             mcODBC.DBFormat(txtEffectiveDate.CtlText, TransTypeFormat.ngTypDate, False) & "' BETWEEN eff_date AND exp_date) " & _
-             " OR ('" & mcODBC.DBFormat(txtExpirationDate.CtlText, TransTypeFormat.ngTypDate, False) & "' BETWEEN eff_date AND exp_date) " & _
-             " OR (eff_date BETWEEN '" & mcODBC.DBFormat(txtEffectiveDate.CtlText, TransTypeFormat.ngTypDate, False) & _
-             "' AND '" & mcODBC.DBFormat(txtExpirationDate.CtlText, TransTypeFormat.ngTypDate, False) & "') " & _
-             " OR (exp_date BETWEEN '" & mcODBC.DBFormat(txtEffectiveDate.Text, TransTypeFormat.ngTypDate, False) & _
-             "' AND '" & mcODBC.DBFormat(txtExpirationDate.CtlText, TransTypeFormat.ngTypDate, False) & "')) "
+             mcODBC.DBFormat(txtEffectiveDate.CtlText, TransTypeFormat.mmFormatDate, False) & "' BETWEEN eff_date AND exp_date) " & _
+             " OR ('" & mcODBC.DBFormat(txtExpirationDate.CtlText, TransTypeFormat.mmFormatDate, False) & "' BETWEEN eff_date AND exp_date) " & _
+             " OR (eff_date BETWEEN '" & mcODBC.DBFormat(txtEffectiveDate.CtlText, TransTypeFormat.mmFormatDate, False) & _
+             "' AND '" & mcODBC.DBFormat(txtExpirationDate.CtlText, TransTypeFormat.mmFormatDate, False) & "') " & _
+             " OR (exp_date BETWEEN '" & mcODBC.DBFormat(txtEffectiveDate.Text, TransTypeFormat.mmFormatDate, False) & _
+             "' AND '" & mcODBC.DBFormat(txtExpirationDate.CtlText, TransTypeFormat.mmFormatDate, False) & "')) "
             ' In open mode the record being edited is excluded, so it cannot conflict with itself.
             If (myMode = mmModeOpen) Then
                 .Where = .Where & " and person_family_info_id != '" & SqlText(msPersonFamilyInfoID) & "' "
@@ -320,11 +320,11 @@ ERROR_HANDLER:
                     ' over-limit branch. A zero income, or a cycle key other than A, M or W,
                     ' stores 0.
                     .Vars(4) = IIf(dbIncome = 0, lbIncome, dbIncome)
-                    .FormatCol(1) = TransTypeFormat.ngTypNumber
-                    .FormatCol(2) = TransTypeFormat.ngTypCurrency
-                    .FormatCol(3) = TransTypeFormat.ngTypDate
-                    .FormatCol(4) = TransTypeFormat.ngTypDate
-                    .FormatCol(5) = TransTypeFormat.ngTypDate
+                    .FormatCol(1) = TransTypeFormat.mmFormatInt
+                    .FormatCol(2) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(3) = TransTypeFormat.mmFormatDate
+                    .FormatCol(4) = TransTypeFormat.mmFormatDate
+                    .FormatCol(5) = TransTypeFormat.mmFormatDate
                     .Signature = CType(-2, SignatureFormat)
                     moTrans(7) = chkRefuse
                 End With
@@ -357,11 +357,11 @@ ERROR_HANDLER:
                     moTrans(5) = txtExpirationDate
                     moTrans(6) = cboIncomeCycle
                     .Vars(1) = IIf(dbIncome = 0, lbIncome, dbIncome)
-                    .FormatCol(1) = TransTypeFormat.ngTypNumber
-                    .FormatCol(2) = TransTypeFormat.ngTypCurrency
-                    .FormatCol(3) = TransTypeFormat.ngTypDate
-                    .FormatCol(4) = TransTypeFormat.ngTypDate
-                    .FormatCol(5) = TransTypeFormat.ngTypDate
+                    .FormatCol(1) = TransTypeFormat.mmFormatInt
+                    .FormatCol(2) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(3) = TransTypeFormat.mmFormatDate
+                    .FormatCol(4) = TransTypeFormat.mmFormatDate
+                    .FormatCol(5) = TransTypeFormat.mmFormatDate
                     .Signature = CType(-1, SignatureFormat)
                     moTrans(7) = chkRefuse
                 End With
@@ -389,11 +389,11 @@ ERROR_HANDLER:
                     moTrans(4) = txtEffectiveDate
                     moTrans(5) = txtExpirationDate
                     moTrans(6) = cboIncomeCycle
-                    .FormatCol(1) = TransTypeFormat.ngTypNumber
-                    .FormatCol(2) = TransTypeFormat.ngTypCurrency
-                    .FormatCol(3) = TransTypeFormat.ngTypDate
-                    .FormatCol(4) = TransTypeFormat.ngTypDate
-                    .FormatCol(5) = TransTypeFormat.ngTypDate
+                    .FormatCol(1) = TransTypeFormat.mmFormatInt
+                    .FormatCol(2) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(3) = TransTypeFormat.mmFormatDate
+                    .FormatCol(4) = TransTypeFormat.mmFormatDate
+                    .FormatCol(5) = TransTypeFormat.mmFormatDate
                     moTrans(7) = chkRefuse
                 End With
                 iRC = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -458,7 +458,7 @@ ERROR_HANDLER:
         Dim bCheckFirst As Boolean
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.ngStatusStart, vbNullString)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusLoading, vbNullString)
         Call SetTabOrder()
         Call mcMisc.SetFormDefaults(Me, True)
         GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(imgCoach, "SLIDINGFEESCHED")
@@ -488,7 +488,7 @@ ERROR_HANDLER:
             lstSlidingFees.Enabled = False
             cmdMenu.Enabled = False
         End If
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.ngStatusStop, vbNullString)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
 
@@ -748,7 +748,7 @@ ERROR_HANDLER:
     Private Sub lstSlidingFees_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstSlidingFees.ItemDblClick
 
         ' Only double-clicks on a cell open a schedule, not clicks on headers or empty areas.
-        If AreaType <> GalraNo.Epm.Components.ListBox.AreaTypeConstants.ngAreaCell Then Exit Sub
+        If AreaType <> GalraNo.Epm.Components.ListBox.ListBoxAreaType.constCellText Then Exit Sub
         Call MMOpenSlidingFeeVerification()
 
     End Sub
@@ -802,9 +802,9 @@ ERROR_HANDLER:
             .AddItem("&Delete", 0, True, False, False)
 
             If ctlTemp Is Nothing Then
-                iAction = .PopupMenu(MouseButtonConstants.ngRightButton, Nothing)
+                iAction = .PopupMenu(2, Nothing)
             Else
-                iAction = .PopupMenu(MouseButtonConstants.ngRightButton, ctlTemp)
+                iAction = .PopupMenu(2, ctlTemp)
             End If
 
             .Destroy()
@@ -863,9 +863,9 @@ ERROR_HANDLER:
             .PersonID = msPersonID
             ' The dates come from columns 2 and 3 and the schedule ID from hidden column 6 of the
             ' selected row. A row must be selected.
-            .EffDate = mcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 2, Nothing), TransTypeFormat.ngTypDate, False)
-            .ExpDate = mcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 3, Nothing), TransTypeFormat.ngTypDate, False)
-            .SlidingFeeSchedulesID = mcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 6, Nothing), TransTypeFormat.ngTypString, False)
+            .EffDate = mcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 2, Nothing), TransTypeFormat.mmFormatDate, False)
+            .ExpDate = mcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 3, Nothing), TransTypeFormat.mmFormatDate, False)
+            .SlidingFeeSchedulesID = mcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 6, Nothing), TransTypeFormat.mmFormatText, False)
             .SlidingFeeMode = 2
             .HOHPersonID = msHOHPersonID
             .DisableFamilyInfo = True
@@ -900,8 +900,8 @@ ERROR_HANDLER:
                     " AND EXISTS (select 1 from practice_mstr_files pmf where pmf.mstr_file_id = s.sliding_fee_id AND pmf.practice_id = '" & SqlText(mcMisc.PracticeID) & "')" 'Fix for.16925 1d- 48195
                 .OrderBy = "ORDER BY a.seq_nbr"
                 ' FormatCol numbers from 1, so 3 and 4 are eff_date and exp_date.
-                .FormatCol(3) = TransTypeFormat.ngTypDate
-                .FormatCol(4) = TransTypeFormat.ngTypDate
+                .FormatCol(3) = TransTypeFormat.mmFormatDate
+                .FormatCol(4) = TransTypeFormat.mmFormatDate
 
             End With
         Else
@@ -917,8 +917,8 @@ ERROR_HANDLER:
                      " AND a.sliding_fee_id = sd.sliding_fee_id" & _
                      " AND EXISTS (select 1 from practice_mstr_files pmf where pmf.mstr_file_id = s.sliding_fee_id AND pmf.practice_id = '" & SqlText(mcMisc.PracticeID) & "')" 'Fix for.16925 1d- 48195
                 .OrderBy = "ORDER BY a.seq_nbr"
-                .FormatCol(3) = TransTypeFormat.ngTypDate
-                .FormatCol(4) = TransTypeFormat.ngTypDate
+                .FormatCol(3) = TransTypeFormat.mmFormatDate
+                .FormatCol(4) = TransTypeFormat.mmFormatDate
 
             End With
         End If
@@ -978,7 +978,7 @@ ERROR_HANDLER:
                     .ItemLevel(iDestRow, Nothing) = iLevel
                     .Selected(iDestRow) = True
                     If bPicture Then
-                        .CellPictureAlign(iDestRow, 1, Nothing) = ALIGN_LEFT
+                        .CellPictureAlign(iDestRow, 1, Nothing) = GalraNo.Epm.Components.ListBox.AlignConstants.Left
                     End If
                     ' Every row's seq_nbr is rewritten to its zero-based list position. With three
                     ' rows, promoting the third stores 0, 1 and 2 with the old second and third
@@ -1025,7 +1025,7 @@ PopError:
         With mclstSlidingFees
             For i = 0 To .ListCount - 1
                 ' Column 6 holds the schedule row ID used as the update key.
-                sPersonSlidingFeeSchedID = mcODBC.DBFormat(.TextMatrix(i, 6, Nothing), TransTypeFormat.ngTypString, False)
+                sPersonSlidingFeeSchedID = mcODBC.DBFormat(.TextMatrix(i, 6, Nothing), TransTypeFormat.mmFormatText, False)
                 ReDim Preserve uSql(i + 1)
                 uSql(i + 1) = New MITAREXTransTSType
                 sSql = "UPDATE practice_person_sliding_fee SET seq_nbr = " & Trim(CStr(i)) & " "

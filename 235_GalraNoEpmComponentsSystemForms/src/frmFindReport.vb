@@ -218,11 +218,11 @@ Friend Class frmFindReport
     Private Sub frmFindReport_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         Cursor.Current = Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.eShowBusy, Nothing)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusWorking, Nothing)
 
         Call SetTabOrder()
 
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.eShowComplete, Nothing)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing)
         Cursor.Current = Cursors.Default
 
     End Sub

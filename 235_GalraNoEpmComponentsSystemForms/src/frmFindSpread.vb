@@ -73,10 +73,10 @@ Friend Class frmFindSpread
 
     Private Sub frmFindSpread_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.Prep, Nothing)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusLoading, Nothing)
         SetTabOrder()
         FormUseObjects()
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.Ready, Nothing)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
 

@@ -24,7 +24,7 @@ Friend Class frmGraph
     Private msHIN As String = String.Empty
     Private mlGraphType As Integer
     Private msPtName As String = String.Empty
-    Private moChartConfiguration As NGEPMChartConfiguration
+    Private moChartConfiguration As GalraNo.Shared.Dashboard.Widgets.NGChartConfiguration
     Private mnuPopup As New MITAREXPopupMenuList
     '
     Public Sub New(ByVal oMisc As MITAREXMisc, ByVal oODBC As NGEPMCDB, ByVal oPlaybook As MITAREXPlayBook)
@@ -93,41 +93,41 @@ Friend Class frmGraph
             Case 14
                 sColName = "weight"
                 sClinicalLabel = "Weight"
-                cTTData.FormatCol(3) = TransTypeFormat.icRealNum
+                cTTData.FormatCol(3) = TransTypeFormat.mmFormatFloat
             Case 15
                 sColName = "pulse"
                 sClinicalLabel = "Pulse"
-                cTTData.FormatCol(3) = TransTypeFormat.icRealNum
+                cTTData.FormatCol(3) = TransTypeFormat.mmFormatFloat
             Case 17
                 sColName = "temperature"
                 sClinicalLabel = "Temperature"
-                cTTData.FormatCol(3) = TransTypeFormat.icRealNum
+                cTTData.FormatCol(3) = TransTypeFormat.mmFormatFloat
             Case 13
                 sColName = "height"
                 sClinicalLabel = "Height"
-                cTTData.FormatCol(3) = TransTypeFormat.icRealNum
+                cTTData.FormatCol(3) = TransTypeFormat.mmFormatFloat
             Case 16
                 ' Diastolic is listed first so that it lands in column 3 (Value1) and systolic
                 ' lands in column 4 (Value2).
                 sColName = "bp_diastolic, bp_systolic"
                 sClinicalLabel = "Blood Pressure"
-                cTTData.FormatCol(4) = TransTypeFormat.icRealNum
+                cTTData.FormatCol(4) = TransTypeFormat.mmFormatFloat
             Case 18
                 sColName = "ud_clinical1"
-                sClinicalLabel = CStr(mcODBC.GetPracticePref(PreferenceKeyID.icUD_Clinical1, False))
-                cTTData.FormatCol(3) = TransTypeFormat.icRealNum
+                sClinicalLabel = CStr(mcODBC.GetPracticePref(PreferenceKeyID.mmUDClinical1, False))
+                cTTData.FormatCol(3) = TransTypeFormat.mmFormatFloat
             Case 19
                 sColName = "ud_clinical2"
-                sClinicalLabel = CStr(mcODBC.GetPracticePref(PreferenceKeyID.icUD_Clinical2, False))
-                cTTData.FormatCol(3) = TransTypeFormat.icRealNum
+                sClinicalLabel = CStr(mcODBC.GetPracticePref(PreferenceKeyID.mmUDClinical2, False))
+                cTTData.FormatCol(3) = TransTypeFormat.mmFormatFloat
             Case 20
                 sColName = "ud_clinical3"
-                sClinicalLabel = CStr(mcODBC.GetPracticePref(PreferenceKeyID.icUD_Clinical3, False))
-                cTTData.FormatCol(3) = TransTypeFormat.icRealNum
+                sClinicalLabel = CStr(mcODBC.GetPracticePref(PreferenceKeyID.mmUDClinical3, False))
+                cTTData.FormatCol(3) = TransTypeFormat.mmFormatFloat
             Case 21
                 sColName = "ud_clinical4"
-                sClinicalLabel = CStr(mcODBC.GetPracticePref(PreferenceKeyID.icUD_Clinical4, False))
-                cTTData.FormatCol(3) = TransTypeFormat.icRealNum
+                sClinicalLabel = CStr(mcODBC.GetPracticePref(PreferenceKeyID.mmUDClinical4, False))
+                cTTData.FormatCol(3) = TransTypeFormat.mmFormatFloat
             ' Any other GraphType leaves the chart without data and the caption as designed.
             Case Else
                 Exit Sub
@@ -144,14 +144,14 @@ Friend Class frmGraph
             .Where = "where practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and person_id = '" & Replace(msHIN, "'", "''") & "'"
             .OrderBy = "order by enc_timestamp asc"
 
-            .FormatCol(2) = TransTypeFormat.icDateTime
+            .FormatCol(2) = TransTypeFormat.MMFormatDateTime
             ' For blood pressure, columns 3 and 4 are formatted as integers. Every other type
             ' formats column 3 as currency.
             If mlGraphType = 16 Then
-                .FormatCol(3) = TransTypeFormat.icInteger
-                .FormatCol(4) = TransTypeFormat.icInteger
+                .FormatCol(3) = TransTypeFormat.mmFormatInt
+                .FormatCol(4) = TransTypeFormat.mmFormatInt
             Else
-                .FormatCol(3) = TransTypeFormat.icCurrency
+                .FormatCol(3) = TransTypeFormat.mmFormatMoney
             End If
 
         End With
@@ -280,7 +280,7 @@ Friend Class frmGraph
         '
         '   Setup Chart Configuration
         If moChartConfiguration Is Nothing Then
-            moChartConfiguration = New NGEPMChartConfiguration
+            moChartConfiguration = New GalraNo.Shared.Dashboard.Widgets.NGChartConfiguration
             AddHandler moChartConfiguration.ColorChanged, AddressOf frmChartConfiguration_ChartColor
             AddHandler moChartConfiguration.ChartChanged, AddressOf frmChartConfiguration_ChartChanged
             AddHandler moChartConfiguration.Rotate, AddressOf frmChartConfiguration_Rotate
@@ -309,7 +309,7 @@ Friend Class frmGraph
         MMBuildPopUpMenu()
 
         Call MMGraphClinicals()
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.icClearStatus, vbNullString)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, vbNullString)
 
         Cursor.Current = Cursors.Default
     End Sub
@@ -327,7 +327,7 @@ Friend Class frmGraph
         ' Returns:      n/a
         '************************************************************************************
         Select Case MsgID
-            Case QBCalls.icClearPatient
+            Case QBCalls.mmWRPollForcedClearChart
                 Close()
         End Select
     End Sub
@@ -392,7 +392,7 @@ Friend Class frmGraph
                 With moChartConfiguration
                     .ChartNumber = 1
                     .ChartColor = oaColor
-                    .SeriesCount = iSeriesCount
+                    .SetSeries = iSeriesCount
                     .ChartNames = saChartNames
                     .Go()
                 End With

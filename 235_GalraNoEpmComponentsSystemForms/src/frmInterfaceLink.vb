@@ -5,7 +5,7 @@ Imports GalraNo.Epm.Components.EventSettings
 Imports GalraNo.Epm.Base
 Imports GalraNo.Epm.Components.Images
 Imports GalraNo.Epm.Components.WhoWhen
-Imports GalraNo.Epm.Components.SystemForms.GatewaySSO
+Imports GalraNo.Shared.UserSecurity.GatewaySSO
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Friend Class frmInterfaceLink
@@ -356,7 +356,7 @@ Friend Class frmInterfaceLink
 
         Cursor.Current = Cursors.WaitCursor
 
-        mcPlaybook.MMStatusMsg(modPlaybook.G_MM_STATUS_BEGIN, Nothing)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusWorking, Nothing)
         If IsSSOSystem And meMode = FormModes.ngModeDelete Then
             DeleteSSOUser()
             Me.Close()
@@ -397,7 +397,7 @@ Friend Class frmInterfaceLink
             mbDirty = False
             mbLoad = False
             miStatus = 0
-            mcPlaybook.MMStatusMsg(modPlaybook.G_MM_STATUS_COMPLETE, Nothing)
+            mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing)
             Cursor.Current = Cursors.Default
         End If
     End Sub
@@ -468,7 +468,7 @@ Friend Class frmInterfaceLink
                     .Trans = "INSERT"
                     .Table = msSourceTable
                     moTrans(1) = cboExtSystem
-                    .FormatCol(1) = TransTypeFormat.ngNumeric
+                    .FormatCol(1) = TransTypeFormat.mmFormatInt
                     .Vars(1) = msKeyID
                     .Vars(2) = txtExternalID.Text
                     If mbPracticeMode Then
@@ -483,13 +483,13 @@ Friend Class frmInterfaceLink
                         moTrans(6) = chkExportEncounter
                         moTrans(7) = chkExportLabOrder
                         moTrans(8) = chkExportMedication
-                        If mcODBC.DBMS = DBMSList.iONT_MSSQL Then
+                        If mcODBC.DBMS = DBMSList.ngSqlServer Then
                             .Vars(5) = txtEffectiveDate.RawData
-                            .VarFormat(5) = TransTypeFormat.ngDate
+                            .VarFormat(5) = TransTypeFormat.mmFormatDate
                         Else
                             If txtEffectiveDate.RawData = String.Empty Then
                                 .Vars(5) = String.Empty
-                                .VarFormat(5) = TransTypeFormat.ngTimeStamp
+                                .VarFormat(5) = TransTypeFormat.mmFormatTimeStamp
                             Else
                                 .Vars(5) = txtEffectiveDate.Text
                             End If
@@ -512,7 +512,7 @@ Friend Class frmInterfaceLink
                         End If
                         .Vars(3) = mcODBC.CreateGUID()
                     End If
-                    .Signature = SignatureFormat.ngInclude
+                    .Signature = SignatureFormat.mmSigFull
                 End With
                 iFailed = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
                 If iFailed = mcODBC.mmErrorDupeKey Then
@@ -530,7 +530,7 @@ Friend Class frmInterfaceLink
                     .Trans = "UPDATE"
                     .Table = msSourceTable
                     moTrans(1) = cboExtSystem
-                    .FormatCol(1) = TransTypeFormat.ngNumeric
+                    .FormatCol(1) = TransTypeFormat.mmFormatInt
                     .Vars(1) = txtExternalID.Text
                     If mbPracticeMode Then
                         .Columns = "external_system_id, export_charge_ind, export_new_patient_ind, export_update_patient_ind, export_delete_charge_ind , export_encounter_ind, export_lab_order_ind, export_medication_ind "
@@ -543,13 +543,13 @@ Friend Class frmInterfaceLink
                         moTrans(6) = chkExportEncounter
                         moTrans(7) = chkExportLabOrder
                         moTrans(8) = chkExportMedication
-                        If mcODBC.DBMS = DBMSList.iONT_MSSQL Then
+                        If mcODBC.DBMS = DBMSList.ngSqlServer Then
                             .Vars(3) = txtEffectiveDate.RawData
-                            .VarFormat(3) = TransTypeFormat.ngDate
+                            .VarFormat(3) = TransTypeFormat.mmFormatDate
                         Else
                             If txtEffectiveDate.RawData = String.Empty Then
                                 .Vars(3) = String.Empty
-                                .VarFormat(3) = TransTypeFormat.ngTimeStamp
+                                .VarFormat(3) = TransTypeFormat.mmFormatTimeStamp
                             Else
                                 .Vars(3) = txtEffectiveDate.Text
                             End If
@@ -582,7 +582,7 @@ Friend Class frmInterfaceLink
                         End If
                     End If
 
-                    .Signature = SignatureFormat.ngReplace
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
                 iFailed = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
 
@@ -624,7 +624,7 @@ Friend Class frmInterfaceLink
                         moTrans(9) = chkExportMedication
                         moTrans(10) = cboExtSystem
                         moTrans(11) = txtEffectiveDate
-                        .FormatCol(11) = TransTypeFormat.ngDateTime
+                        .FormatCol(11) = TransTypeFormat.MMFormatDateTime
                     Else
                         If msSourceTable = "person_external_xref" Then '9877
                             .Columns = "external_id"
@@ -730,7 +730,7 @@ bad:
     End Sub
 
     Private Sub cboExtSystem_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboExtSystem.ClickEvent
-        mcEventSettings.UseObject(cboExtSystem, EventAction.CboDropsClicks, Nothing)
+        mcEventSettings.UseObject(cboExtSystem, EventAction.ngEAClickCombo, Nothing)
     End Sub
 
     Private Sub cboExtSystem_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboExtSystem.CloseUp
@@ -739,7 +739,7 @@ bad:
 
     Private Sub cboExtSystem_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboExtSystem.KeyDown
         If e.KeyCode = Keys.Down Then
-            mcEventSettings.UseObject(cboExtSystem, EventAction.CboKeyDownDown, Nothing)
+            mcEventSettings.UseObject(cboExtSystem, EventAction.ngEADownArrowCombo, Nothing)
         End If
     End Sub
 

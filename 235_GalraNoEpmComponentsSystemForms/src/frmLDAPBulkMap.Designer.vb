@@ -72,18 +72,18 @@ Partial Class frmLDAPBulkMap
         Me.lstLDAPObjects.AutoKeySearch = False
         Me.lstLDAPObjects.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstLDAPObjects.CellEditLimit = -1
-        Me.lstLDAPObjects.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.ngCharModeAnyChar
+        Me.lstLDAPObjects.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
         Me.lstLDAPObjects.HotTracking = False
         Me.lstLDAPObjects.IgnoreSearchEvents = False
         Me.lstLDAPObjects.IsSizing = False
         Me.lstLDAPObjects.Location = New System.Drawing.Point(8, 24)
         Me.lstLDAPObjects.Name = "lstLDAPObjects"
-        Me.lstLDAPObjects.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.ngAlignLeft
+        Me.lstLDAPObjects.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstLDAPObjects.ScrollTips = False
         Me.lstLDAPObjects.Size = New System.Drawing.Size(1355, 383)
         Me.lstLDAPObjects.TabIndex = 0
         Me.lstLDAPObjects.UseManualScrolls = False
-        Me.lstLDAPObjects.ScrollBars = GalraNo.Epm.Components.ListBox.ListBoxScrollBarConstants.ngBarsBoth
+        Me.lstLDAPObjects.ScrollBars = GalraNo.Epm.Components.ListBox.ListBoxScrollBarConstants.scrollBoth
         '
         'Label1
         '

@@ -194,7 +194,7 @@ Friend Class frmLDAPBulkMap
 
 	Private Sub frmLDAPBulkMap_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.ngMsgWaitSave, Nothing)
+        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.mmStatusWorking, Nothing)
         Call SetTabOrder()
         mcMisc.SetFormDefaults(Me, True)
 		InitForm()
@@ -209,7 +209,7 @@ Friend Class frmLDAPBulkMap
         mbDirty = False
         mbLoad = False
         miStatus = 0
-        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.ngMsgReady, Nothing)
+        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing)
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 	End Sub
 
@@ -276,7 +276,7 @@ Friend Class frmLDAPBulkMap
 			' Fifteen columns. Their indexes are fixed by the row string built in
 			' LoadMappingResults and by the column reads in cmdOk_Click.
 			.Columns = 15
-			.ColumnStyle(0) = Epm.Components.ListBox.ColumnStyleSettings.ngColumnStyleFlag32
+			.ColumnStyle(0) = Epm.Components.ListBox.ColumnStylesEx.colStyleNone
 			.ColumnWidth(0) = lstLDAPObjects.WidthOfTextString("XXXX")
 			' Width 0 hides the user id while keeping it available as the update key.
 			.ColumnWidth(1) = 0 'hidden
@@ -308,7 +308,7 @@ Friend Class frmLDAPBulkMap
             .ColumnText(12) = "LDAP Domain"
             .ColumnText(13) = "LDAP Distinguished Name"
             .ColumnText(14) = "LDAP UPN"
-			.UseCheckBox(0) = True
+			.UseCheckBox(0)
 			.SetHeader()
 			.RecalcHorizontalExtent()
 			.AutoRespond = False
@@ -436,13 +436,13 @@ L1:
         Next
 
         ' Initial order is by user id, column 1.
-        lstLDAPObjects.SortDependents(0, 1, Epm.Components.ListBox.ListBoxSort.ngSortAscending, False, "")
+        lstLDAPObjects.SortDependents(0, 1, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
 
     End Sub
     Private Sub lstLDAPObjects_ItemClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstLDAPObjects.ItemClick
-        If AreaType = Epm.Components.ListBox.ListBoxArea.ngListHeader Then
+        If AreaType = Epm.Components.ListBox.ListBoxAreaType.constColumn Then
             ' Clicking a column header re-sorts ascending by that column.
-            lstLDAPObjects.SortDependents(0, ColNum, Epm.Components.ListBox.ListBoxSort.ngSortAscending, False, "")
+            lstLDAPObjects.SortDependents(0, ColNum, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
         End If
     End Sub
 End Class

@@ -52,13 +52,13 @@
         Me.lstLDAPObjects.AutoKeySearch = False
         Me.lstLDAPObjects.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstLDAPObjects.CellEditLimit = -1
-        Me.lstLDAPObjects.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.ngAllChars
+        Me.lstLDAPObjects.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
         Me.lstLDAPObjects.HotTracking = False
         Me.lstLDAPObjects.IgnoreSearchEvents = False
         Me.lstLDAPObjects.IsSizing = False
         Me.lstLDAPObjects.Location = New System.Drawing.Point(8, 24)
         Me.lstLDAPObjects.Name = "lstLDAPObjects"
-        Me.lstLDAPObjects.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.ngLeftAlign
+        Me.lstLDAPObjects.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstLDAPObjects.ScrollTips = False
         Me.lstLDAPObjects.Size = New System.Drawing.Size(682, 277)
         Me.lstLDAPObjects.TabIndex = 0
@@ -93,7 +93,7 @@
         Me.cboDomainSearch.BulkUpdate = False
         Me.cboDomainSearch.CalledFromTasking = False
         Me.cboDomainSearch.CheckList = False
-        Me.cboDomainSearch.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngSort
+        Me.cboDomainSearch.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboDomainSearch.GrandeItemList = False
         Me.cboDomainSearch.Indented = False
         Me.cboDomainSearch.Location = New System.Drawing.Point(8, 37)

@@ -187,7 +187,7 @@ Friend Class frmLDAPLink
 
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.MMEndStatusMsg, Nothing)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing)
 
         SetTabOrder()
 
@@ -228,7 +228,7 @@ Friend Class frmLDAPLink
         miStatus = 0
 
 
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.MMBeginStatusMsg, Nothing)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusLoading, Nothing)
 
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
 
@@ -415,7 +415,7 @@ SQLError:
             .RecalcHorizontalExtent()
 
             .AutoRespond = False
-            .ScrollBars = GalraNo.Epm.Components.ListBox.ListBoxScrollBarConstants.ngBoth
+            .ScrollBars = GalraNo.Epm.Components.ListBox.ListBoxScrollBarConstants.scrollBoth
         End With
 
 MMDone:
@@ -562,18 +562,18 @@ MMErrorHandler:
             Next
 
             ' Results are sorted by username (column 1) after the whole list is loaded.
-            .SortDependents(0, 1, GalraNo.Epm.Components.ListBox.ListBoxSort.ngAlphaNumeric, False, "")
+            .SortDependents(0, 1, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
         End With
 
         lstLDAPObjects.AutoScroll = True
-        lstLDAPObjects.ScrollBars = GalraNo.Epm.Components.ListBox.ListBoxScrollBarConstants.ngBoth
+        lstLDAPObjects.ScrollBars = GalraNo.Epm.Components.ListBox.ListBoxScrollBarConstants.scrollBoth
 
     End Sub
 
     Private Sub lstLDAPObjects_ItemClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstLDAPObjects.ItemClick
         '-- Purpose: Used for sorting...
         If AreaType = 6 Then
-            Call lstLDAPObjects.SortDependents(0, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.ngAlphaNumeric, False, "")
+            Call lstLDAPObjects.SortDependents(0, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
         End If
     End Sub
 

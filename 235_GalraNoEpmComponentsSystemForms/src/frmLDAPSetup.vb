@@ -89,7 +89,7 @@ Friend Class frmLDAPSetup
     End Sub
     Private Sub frmLDAPSetup_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Cursor.Current = Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.Clear, Nothing) 'prevent any user activity until loading done
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusLoading, Nothing) 'prevent any user activity until loading done
 
         'Load setup
         Call SetTabOrder()
@@ -114,7 +114,7 @@ Friend Class frmLDAPSetup
         mbLoad = False
         miStatus = 0
 
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.Normal, Nothing) 'allow user activity since loading done
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing) 'allow user activity since loading done
         Cursor.Current = Cursors.Default
 
         SetControls()
@@ -203,7 +203,7 @@ Friend Class frmLDAPSetup
                         ' LDAP_distinguished_name, the fourth column paired with Vars(4).
                         .VarColumns = "LDAP_domain, LDAP_username, LDAP_GUID, LDAP_distinguished_name"
                         .Where = "where LDAP_domain = '" & Strings.Replace(cmbDomain.Text, "'", "''") & "' and user_id < -999"
-                        .Signature = SignatureFormat.STANDARD
+                        .Signature = SignatureFormat.mmSigPartial
 
                     End With
                     iRow = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -229,7 +229,7 @@ Friend Class frmLDAPSetup
                         ' The login and last names are built from the new id, so id -1000 gives
                         ' login_id "LDAP_Proxy_-1000" and last_name "Proxy_-1000".
                         .VarColumns = "LDAP_domain, LDAP_username, LDAP_GUID, LDAP_distinguished_name, user_id, login_id, first_name, last_name, enterprise_id, practice_id"
-                        .Signature = SignatureFormat.APPLICATION
+                        .Signature = SignatureFormat.mmSigFull
                     End With
                     iRow = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
                 End If

@@ -52,13 +52,13 @@
 		Me.lstTemplate.AutoKeySearch = False
 		Me.lstTemplate.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
 		Me.lstTemplate.CellEditLimit = 0
-		Me.lstTemplate.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.ModeAlphanumeric
+		Me.lstTemplate.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
 		Me.lstTemplate.HotTracking = False
 		Me.lstTemplate.IgnoreSearchEvents = False
 		Me.lstTemplate.IsSizing = False
 		Me.lstTemplate.Location = New System.Drawing.Point(8, 102)
 		Me.lstTemplate.Name = "lstTemplate"
-		Me.lstTemplate.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.EDPLeftTop
+		Me.lstTemplate.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.LeftTop
 		Me.lstTemplate.ScrollTips = False
 		Me.lstTemplate.Size = New System.Drawing.Size(220, 122)
 		Me.lstTemplate.TabIndex = 1
@@ -71,7 +71,7 @@
 		Me.cboEditor.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
 		Me.cboEditor.BulkUpdate = False
 		Me.cboEditor.CheckList = False
-		Me.cboEditor.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngeStandard
+		Me.cboEditor.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownCombo
 		Me.cboEditor.Indented = False
 		Me.cboEditor.Location = New System.Drawing.Point(8, 61)
 		Me.cboEditor.MaxDropDownLines = 8

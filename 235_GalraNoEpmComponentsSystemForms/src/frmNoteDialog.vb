@@ -39,7 +39,7 @@ Public Class frmNoteDialog
         chkPracFooter.Enabled = False
         ' When the practice has no logo preference, the logo box is hidden and the footer, seal
         ' and buttons move up. The seal box takes the logo box's old slot.
-        If mcODBC.GetPracticePref(PreferenceKeyID.ChartNotesPracLogo, False) = Nothing Then
+        If mcODBC.GetPracticePref(PreferenceKeyID.mmImageID, False) = Nothing Then
             chkPracImage.Visible = False
             chkPracFooter.Top = lstTemplate.Top + lstTemplate.Height + 5
             chkSeal.Top = chkPracImage.Top
@@ -62,11 +62,11 @@ Public Class frmNoteDialog
             MajorList(1) = txtSubject
             MajorList(2) = cboEditor
             .CodeListFile(2) = "ct_note_editor"
-            .FormatCol(2) = TransTypeFormat.NGTCliSpecTrim
+            .FormatCol(2) = TransTypeFormat.mmFormatText
         End With
         mmResult = mcMisc.Process(mcODBC.DBSetMaxLengths(MajorList, mmsql))
 		miEditorEnum = 0
-        editor = mcODBC.GetUserPref(PreferenceKeyID.NotesDefaultEditor, True)
+        editor = mcODBC.GetUserPref(PreferenceKeyID.mmDefNoteEditor, True)
         If editor <> Nothing Then
             mcMisc.ComboFindString(cboEditor, editor, 1)
             ' If the saved default editor is not in the list, the method returns here and
@@ -89,11 +89,11 @@ Public Class frmNoteDialog
             End Select
         End If
         ' Without sign permission the seal box is disabled.
-        If mcSecurity.CheckOperation(Security.PermPosOperation.pwSignNarrative) = False Then
+        If mcSecurity.CheckOperation(Security.PermPosOperation.ngSealChartNotesSecure) = False Then
             chkSeal.Enabled = False
         End If
         ' It is enabled again only with seal permission and when the box is already checked.
-        If mcSecurity.CheckOperation(Security.PermPosOperation.pwSealNarrative) AndAlso chkSeal.Checked Then
+        If mcSecurity.CheckOperation(Security.PermPosOperation.ngSealChartNotesSecure) AndAlso chkSeal.Checked Then
             chkSeal.Enabled = True
         End If
         mmsql = Nothing
@@ -177,7 +177,7 @@ Public Class frmNoteDialog
 			.ColumnWidth(2) = 7
 			.SetHeader()
 			.RecalcHorizontalExtent()
-			.ColHeaderAppearance = GalraNo.Epm.Components.ListBox.ListBoxHeaderAppearance.EDPHDRNONEZERO
+			.ColHeaderAppearance = GalraNo.Epm.Components.ListBox.ListBoxHeaderAppearance.headerNone
 			.AutoRespond = False
 		End With
 	End Sub
@@ -278,14 +278,14 @@ Public Class frmNoteDialog
 	
 	Private Sub frmNoteDialog_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.AppStart_msg, Nothing)
+        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.mmStatusLoading, Nothing)
         mcMisc.SetFormDefaults(Me, True)
 		SetTabOrder()
 		MMFormUseObjects()
 		MMSetupListBoxes()
 		MMPopulateControls()
 		ValidateData(False)
-        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.AppReady_msg, Nothing)
+        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.mmStatusReady, Nothing)
 		' This is set only after the whole load sequence has run.
 		miStatus = 2
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default

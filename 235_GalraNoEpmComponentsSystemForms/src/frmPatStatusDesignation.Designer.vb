@@ -40,7 +40,7 @@ Partial Class frmPatStatusDesignation
 		Me.cboPatStsDesignation.BulkUpdate = False
 		Me.cboPatStsDesignation.CalledFromTasking = False
 		Me.cboPatStsDesignation.CheckList = False
-		Me.cboPatStsDesignation.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.NGComboBoxListItem
+		Me.cboPatStsDesignation.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
 		Me.cboPatStsDesignation.GrandeItemList = False
 		Me.cboPatStsDesignation.Indented = False
 		Me.cboPatStsDesignation.Location = New System.Drawing.Point(12, 27)

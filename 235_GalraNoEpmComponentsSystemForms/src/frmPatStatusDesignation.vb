@@ -115,7 +115,7 @@ Partial Friend Class frmPatStatusDesignation
 
 	Private Sub cboPatStsDesignation_ClickEvent(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
 		If mbLoading Then Exit Sub
-		mcEventSettings.UseObject(cboPatStsDesignation, EventSettings.EventAction.COMBOBOX_CLICK, Nothing)
+		mcEventSettings.UseObject(cboPatStsDesignation, EventSettings.EventAction.ngEAClickCombo, Nothing)
 	End Sub
 
 	Private Sub cboPatStsDesignation_CloseUp(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
@@ -124,7 +124,7 @@ Partial Friend Class frmPatStatusDesignation
 
 	Private Sub cboPatStsDesignation_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 		If e.KeyCode = Keys.Down Then
-			mcEventSettings.UseObject(cboPatStsDesignation, EventSettings.EventAction.COMBOBOX_POP_DOWN, Nothing)
+			mcEventSettings.UseObject(cboPatStsDesignation, EventSettings.EventAction.ngEADownArrowCombo, Nothing)
 		End If
 	End Sub
 
@@ -175,13 +175,13 @@ Partial Friend Class frmPatStatusDesignation
 				Else
 					.Where = .Where & "and pat_status_designation_id <> '" & msAlias & "' "
 				End If
-				.Where = .Where & "and person_id = '" & msPersonID & "' and (('" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.NGDateType, False) & "' >= eff_date and '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.NGDateType, False) & "' <= exp_date) or "
-				.Where = .Where & "('" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.NGDateType, False) & "' >= eff_date and '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.NGDateType, False) & "' <= exp_date) or "
+				.Where = .Where & "and person_id = '" & msPersonID & "' and (('" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' >= eff_date and '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' <= exp_date) or "
+				.Where = .Where & "('" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "' >= eff_date and '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "' <= exp_date) or "
 				.Where = .Where & "(" & mcODBC.GetDBIsBlankOrNull("eff_date") & " and " & mcODBC.GetDBIsBlankOrNull("exp_date") & " ) or "
-				.Where = .Where & "(eff_date between '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.NGDateType, False) & "' and '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.NGDateType, False) & "') or "
-				.Where = .Where & "(exp_date between '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.NGDateType, False) & "' and '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.NGDateType, False) & "') or "
-				.Where = .Where & "(eff_date <= '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.NGDateType, False) & "' and " & mcODBC.GetDBIsBlankOrNull("exp_date") & ") or "
-				.Where = .Where & "(exp_date >= '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.NGDateType, False) & "' and " & mcODBC.GetDBIsBlankOrNull("eff_date") & ") )"
+				.Where = .Where & "(eff_date between '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' and '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "') or "
+				.Where = .Where & "(exp_date between '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' and '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "') or "
+				.Where = .Where & "(eff_date <= '" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' and " & mcODBC.GetDBIsBlankOrNull("exp_date") & ") or "
+				.Where = .Where & "(exp_date >= '" & mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) & "' and " & mcODBC.GetDBIsBlankOrNull("eff_date") & ") )"
 			End With
 		End If
 		If Len(txtEffDate.RawData) > 0 And Len(txtExpDate.RawData) = 0 Then
@@ -197,8 +197,8 @@ Partial Friend Class frmPatStatusDesignation
 				Else
 					.Where = .Where & "and pat_status_designation_id <> '" & msAlias & "' "
 				End If
-				.Where = .Where & "and person_id = '" & msPersonID & "' and (('" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.NGDateType, False) & "' between eff_date and exp_date) or "
-				.Where = .Where & "('" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.NGDateType, False) & "' <= eff_date) )"
+				.Where = .Where & "and person_id = '" & msPersonID & "' and (('" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' between eff_date and exp_date) or "
+				.Where = .Where & "('" & mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) & "' <= eff_date) )"
 			End With
 		End If
 		i = mcMisc.Process(mcODBC.DBLoadArray(trans, sRows, iColCount, lRowCount, Nothing))
@@ -222,7 +222,7 @@ ErrorHandler:
 
 		Cursor.Current = Cursors.WaitCursor
 
-		mcPlaybook.MMStatusMsg(StatusMsgCalls.NG_STARTTASK, Nothing)
+		mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusWorking, Nothing)
 		mbLoading = True
 
 		Call SetTabOrder()
@@ -254,7 +254,7 @@ ErrorHandler:
 		mbForceUnload = False
 		mbLoading = False
 		miStatus = 3006
-		mcPlaybook.MMStatusMsg(StatusMsgCalls.NG_ENDTASK, Nothing)
+		mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing)
 		' Setting to the default cursor
 		Cursor.Current = Cursors.Default
 	End Sub
@@ -329,7 +329,7 @@ ErrorHandler:
 					.VarColumns = "exp_date,modify_timestamp_tz"
 					.Where = "WHERE practice_id = '" & mcMisc.PracticeID & "' " & _
 									 "and person_id = '" & msPersonID & "' and (exp_date = '' or exp_date is null) "
-					.Vars(1) = mcODBC.DBFormat(VB6.Format(DateAdd(DateInterval.Day, -1, CDate(txtEffDate.Text)), "MM/dd/yyyy"), TransTypeFormat.NGDateType, False)
+					.Vars(1) = mcODBC.DBFormat(VB6.Format(DateAdd(DateInterval.Day, -1, CDate(txtEffDate.Text)), "MM/dd/yyyy"), TransTypeFormat.mmFormatDate, False)
 					.Vars(2) = CStr(timezoneRefId)
 					.Signature = -1
 				End With
@@ -353,9 +353,9 @@ ErrorHandler:
 					.Vars(4) = CStr(timezoneRefId)
 					.Vars(5) = CStr(timezoneRefId)
 					.Signature = -2
-					.FormatCol(1) = TransTypeFormat.NGStringType
-					.FormatCol(2) = TransTypeFormat.NGDateType
-					.FormatCol(3) = TransTypeFormat.NGDateType
+					.FormatCol(1) = TransTypeFormat.mmFormatText
+					.FormatCol(2) = TransTypeFormat.mmFormatDate
+					.FormatCol(3) = TransTypeFormat.mmFormatDate
 				End With
 				iret = mcMisc.Process(mcODBC.DBTransSingle(sAry, trans, Nothing))
 
@@ -375,9 +375,9 @@ ErrorHandler:
 					sAry(2) = txtEffDate
 					sAry(3) = txtExpDate
 
-					.FormatCol(1) = TransTypeFormat.NGStringType
-					.FormatCol(2) = TransTypeFormat.NGDateType
-					.FormatCol(3) = TransTypeFormat.NGDateType
+					.FormatCol(1) = TransTypeFormat.mmFormatText
+					.FormatCol(2) = TransTypeFormat.mmFormatDate
+					.FormatCol(3) = TransTypeFormat.mmFormatDate
 					.Signature = -1
 				End With
 				iret = mcMisc.Process(mcODBC.DBTransSingle(sAry, trans, Nothing))
@@ -395,8 +395,8 @@ ErrorHandler:
 					sAry(2) = txtEffDate
 					sAry(3) = txtExpDate
 
-					.FormatCol(2) = TransTypeFormat.NGDateType
-					.FormatCol(3) = TransTypeFormat.NGDateType
+					.FormatCol(2) = TransTypeFormat.mmFormatDate
+					.FormatCol(3) = TransTypeFormat.mmFormatDate
 				End With
 				iret = mcMisc.Process(mcODBC.DBTransSingle(sAry, trans, Nothing))
 			Case "LOAD"
@@ -424,7 +424,7 @@ ErrorHandler:
 		If ValidateData(True) Then
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
-			If Len(txtEffDate.RawData) > 0 And Len(txtExpDate.RawData) > 0 AndAlso mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.NGDateType, False) > mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.NGDateType, False) Then
+			If Len(txtEffDate.RawData) > 0 And Len(txtExpDate.RawData) > 0 AndAlso mcODBC.DBFormat(txtEffDate.Text, TransTypeFormat.mmFormatDate, False) > mcODBC.DBFormat(txtExpDate.Text, TransTypeFormat.mmFormatDate, False) Then
 				mcMisc.ShowMessageBox("The effective date must be less than or equal to the expiration date.", VB.MsgBoxStyle.Information, "")
 				txtEffDate.Focus()
 			ElseIf MMCheckOverlappingDates() = True Then
@@ -443,7 +443,7 @@ ErrorHandler:
 
 				LogPHISigEvents(sOriginalPatStatusValues, sNewPatStatusValue, sMessage, msPersonID)
 
-				mcPlaybook.MMPostMessage(QBCalls.mmRefreshAll, Nothing, msPersonID)
+				mcPlaybook.MMPostMessage(QBCalls.mmWRRefreshActivePatient, Nothing, msPersonID)
 				mbDirty = False
 				Me.Close()
 				miStatus = 3011
@@ -471,7 +471,7 @@ ErrorHandler:
 		oEvents = oLayer.MMEvents
 		' Set the sources
 		oSources = oEvents.MMSourceIDs
-		oSources(SourceIDConstants.mmSourceItemID).ID = sPersonID
+		oSources(SourceIDConstants.mmSourcePersonID).ID = sPersonID
 		oSources = Nothing
 
 		If Len(sOldValue) = 0 Then
@@ -486,7 +486,7 @@ ErrorHandler:
 		oEvent = oEvents.Add(Nothing)
 		' Set values
 		With oEvent
-			.ID = EventIDConstants.mmEvent_PT_EST_PAY_SCHEDULE
+			.ID = EventIDConstants.mmPatientStatusChange
 			.Message = sMessage
 			.OldData = sOldValue
 			.NewData = sNewValue

@@ -79,15 +79,15 @@ Friend Class frmPracticeClosing
                         .Table = "practice_misc"
                         .Trans = "update"
                         .Columns = "current_closing_date"
-                        .Signature = Odbc.SignatureFormat.Modify
+                        .Signature = Odbc.SignatureFormat.mmSigPartial
                         moTrans(1) = txtThru
-                        .FormatCol(1) = Odbc.TransTypeFormat.gl_DATA_TYPE_DATE
+                        .FormatCol(1) = Odbc.TransTypeFormat.mmFormatDate
                         ' The min override date is written only when it was edited. The column
                         ' list order must match moTrans(1) and moTrans(2). Index 0 is not used.
                         If mbMinDateDirty Then
                             .Columns = .Columns & ", min_override_closing_date"
                             moTrans(2) = txtMinDate
-                            .FormatCol(2) = Odbc.TransTypeFormat.gl_DATA_TYPE_DATE
+                            .FormatCol(2) = Odbc.TransTypeFormat.mmFormatDate
                         End If
                         ' Single quotes are doubled so the practice ID stays inside the SQL
                         ' literal.
@@ -100,9 +100,9 @@ Friend Class frmPracticeClosing
                         .Table = "practice_misc"
                         .Trans = "update"
                         .Columns = "min_override_closing_date"
-                        .Signature = Odbc.SignatureFormat.Modify
+                        .Signature = Odbc.SignatureFormat.mmSigPartial
                         moTrans(1) = txtMinDate
-                        .FormatCol(1) = Odbc.TransTypeFormat.gl_DATA_TYPE_DATE
+                        .FormatCol(1) = Odbc.TransTypeFormat.mmFormatDate
                         .Where = "where practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "'"
                     End With
                     X = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -113,7 +113,7 @@ Friend Class frmPracticeClosing
 
                 If sDate = vbNullString Then
                     ' With no closing date available, the box shows the server's current date.
-                    txtThru.Text = mcODBC.DBFormat(mcODBC.DBGetDateTime("YYYYMMDD"), Odbc.TransTypeFormat.gl_DATA_TYPE_DATE, True)
+                    txtThru.Text = mcODBC.DBFormat(mcODBC.DBGetDateTime("YYYYMMDD"), Odbc.TransTypeFormat.mmFormatDate, True)
                 Else
                     txtThru.Text = sDate
                 End If
@@ -124,7 +124,7 @@ Friend Class frmPracticeClosing
                     Me.msCurrDate = txtThru.Text
                 End If
 
-                sDate = mcODBC.DBFormat(mcODBC.GetPracticePref(App.PreferenceKeyID.prac_close_minor_override, False), Odbc.TransTypeFormat.gl_DATA_TYPE_DATE, True)
+                sDate = mcODBC.DBFormat(mcODBC.GetPracticePref(App.PreferenceKeyID.mmMinOverrideClosingDate, False), Odbc.TransTypeFormat.mmFormatDate, True)
                 txtMinDate.Text = sDate
                 msMinClosingDate = sDate
         End Select
@@ -237,7 +237,7 @@ Fin:
             SQL("UPDATE")
             ' The preference cache is reset so later reads of the closing dates see the new
             ' values.
-            mcODBC.ResetCache(App.PrefCacheID.practice)
+            mcODBC.ResetCache(App.PrefCacheID.mmCacheIDPracticePrefs)
             ' The flags must be cleared before Close, or FormClosing would ask again to save
             ' changes.
             mbDirty = False
@@ -298,7 +298,7 @@ Fin:
             txtThru.Visible = False
         End If
 
-        If (mcSecurity.CheckOperation(Security.PermPosOperation.CYBOPS_CHANGE_PRACTICE_MASTER_DATA)) Then
+        If (mcSecurity.CheckOperation(Security.PermPosOperation.ngMinOverrideClosingDateSecure)) Then
 
             If Me.Mode = Me.mmModePracClosingOverride Then
                 ' At 15 twips per pixel (96 DPI), 120 and 330 twips give 8 and 22 px, the spot of
@@ -339,7 +339,7 @@ Fin:
         mbMinDateDirty = False
         mbForceUnload = False
 
-        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.CLEAR, vbNullString)
+        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
     End Sub
 
@@ -460,12 +460,12 @@ Fin:
             fmtDate = sFormat
         End If
 
-        ' When ng_curr_date_thru_is is set, the server date is used and the stored processing date
+        ' When the auto-close preference (mmAutoCloseInd) is set, the server date is used and the stored processing date
         ' is ignored.
-        If mcODBC.GetPracticePref(App.PreferenceKeyID.ng_curr_date_thru_is, False) Then
+        If mcODBC.GetPracticePref(App.PreferenceKeyID.mmAutoCloseInd, False) Then
             retDate = mcODBC.DBGetDateTime(fmtDate)
         Else
-            sProcDate = mcODBC.GetPracticePref(App.PreferenceKeyID.current_proc_date, False)
+            sProcDate = mcODBC.GetPracticePref(App.PreferenceKeyID.mmCurrentClosingDate, False)
             If sProcDate = vbNullString Then
                 retDate = mcODBC.DBGetDateTime(fmtDate)
             Else

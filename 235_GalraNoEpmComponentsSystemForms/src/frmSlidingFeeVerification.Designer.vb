@@ -79,13 +79,13 @@ Partial Class frmSlidingFeeVerification
         Me.lstFamilyInfo.AutoKeySearch = False
         Me.lstFamilyInfo.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstFamilyInfo.CellEditLimit = -1
-        Me.lstFamilyInfo.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.Alpha
+        Me.lstFamilyInfo.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.OneCharacter
         Me.lstFamilyInfo.HotTracking = False
         Me.lstFamilyInfo.IgnoreSearchEvents = False
         Me.lstFamilyInfo.IsSizing = False
         Me.lstFamilyInfo.Location = New System.Drawing.Point(32, 18)
         Me.lstFamilyInfo.Name = "lstFamilyInfo"
-        Me.lstFamilyInfo.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left_Top
+        Me.lstFamilyInfo.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.LeftTop
         Me.lstFamilyInfo.ScrollTips = False
         Me.lstFamilyInfo.Size = New System.Drawing.Size(520, 63)
         Me.lstFamilyInfo.TabIndex = 10
@@ -145,7 +145,7 @@ Partial Class frmSlidingFeeVerification
         Me.cboSlidingFeeSched.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.cboSlidingFeeSched.BulkUpdate = False
         Me.cboSlidingFeeSched.CheckList = False
-        Me.cboSlidingFeeSched.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.cbList
+        Me.cboSlidingFeeSched.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboSlidingFeeSched.Indented = False
         Me.cboSlidingFeeSched.Location = New System.Drawing.Point(8, 22)
         Me.cboSlidingFeeSched.MaxDropDownLines = 8

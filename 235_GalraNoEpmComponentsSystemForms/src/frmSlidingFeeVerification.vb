@@ -190,7 +190,7 @@ Friend Class frmSlidingFeeVerification
     End Sub
 
     Private Sub cmdCancel_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles cmdCancel.Click, Button2.Click
-        miReturnCode = ngCancel
+        miReturnCode = 3006
         Me.Close()
     End Sub
 
@@ -201,10 +201,10 @@ Friend Class frmSlidingFeeVerification
         ' the combo's first selected item.
         If Not ValidateData(True) Then Exit Sub
 
-        ' Nothing changed, so this closes through the cancel path and ReturnCode is ngCancel.
+        ' Nothing changed, so this closes through the cancel path and ReturnCode is 3006.
         If Dirty = False Then
             cmdCancel_Click(cmdCancel, New System.EventArgs())
-        ElseIf mcODBC.DBFormat(txtEffectiveDate.Text, ngDateReverse, False) > mcODBC.DBFormat(txtExpirationDate.Text, ngDateReverse, False) Then
+        ElseIf mcODBC.DBFormat(txtEffectiveDate.Text, TransTypeFormat.mmFormatDate, False) > mcODBC.DBFormat(txtExpirationDate.Text, TransTypeFormat.mmFormatDate, False) Then
             'Validate Effective and expiration dates
             mcMisc.ShowMessageBox("The effective date must be less than the expiration date.", MsgBoxStyle.Information, "")
             ' Compares the DBFormat strings of both dates. Equal dates pass; only an effective
@@ -222,7 +222,7 @@ Friend Class frmSlidingFeeVerification
 
             'Database Activity
             SQL(sActivity)
-            miReturnCode = ngOK
+            miReturnCode = 3011
             ' Cleared before Close so that FormClosing does not ask to save again.
             Dirty = False
             Me.Close()
@@ -262,8 +262,8 @@ Friend Class frmSlidingFeeVerification
                         .Vars(1) = mcMisc.PracticeID
                         .Vars(2) = msEncId
                         .Vars(3) = mcODBC.CreateGUID()
-                        .FormatCol(1) = ngDateReverse
-                        .FormatCol(2) = ngDateReverse
+                        .FormatCol(1) = TransTypeFormat.mmFormatDate
+                        .FormatCol(2) = TransTypeFormat.mmFormatDate
                         .Signature = -2
                     End With
                 Else
@@ -279,8 +279,8 @@ Friend Class frmSlidingFeeVerification
                         .Vars(1) = mcMisc.PracticeID
                         .Vars(2) = msPersonID
                         .Vars(3) = mcODBC.CreateGUID()
-                        .FormatCol(1) = ngDateReverse
-                        .FormatCol(2) = ngDateReverse
+                        .FormatCol(1) = TransTypeFormat.mmFormatDate
+                        .FormatCol(2) = TransTypeFormat.mmFormatDate
                         .Signature = -2
                     End With
                 End If
@@ -288,7 +288,7 @@ Friend Class frmSlidingFeeVerification
                 ' Shared by both insert branches; mcTrans.Table in the message names whichever
                 ' table was used.
                 iSQL = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
-                If iSQL <> SQL_SUCCESS Then
+                If iSQL <> -1 Then
                     Err.Raise(50000, "NGEPMSystemForms::frmSlidingFeeVerification::SQL", "Database error occurred [iRC = " & Trim(iSQL) & "] when attempting to insert a record into the '" & mcTrans.Table & "' table.  Refer to the ODBC Error Log for more details.")
                 End If
 
@@ -307,8 +307,8 @@ Friend Class frmSlidingFeeVerification
                         moTrans(1) = txtEffectiveDate
                         moTrans(2) = txtExpirationDate
                         moTrans(3) = cboSlidingFeeSched
-                        .FormatCol(1) = ngDateReverse
-                        .FormatCol(2) = ngDateReverse
+                        .FormatCol(1) = TransTypeFormat.mmFormatDate
+                        .FormatCol(2) = TransTypeFormat.mmFormatDate
                         .Signature = -1
                     End With
                 Else
@@ -321,14 +321,14 @@ Friend Class frmSlidingFeeVerification
                         moTrans(1) = txtEffectiveDate
                         moTrans(2) = txtExpirationDate
                         moTrans(3) = cboSlidingFeeSched
-                        .FormatCol(1) = ngDateReverse
-                        .FormatCol(2) = ngDateReverse
+                        .FormatCol(1) = TransTypeFormat.mmFormatDate
+                        .FormatCol(2) = TransTypeFormat.mmFormatDate
                         .Signature = -1
                     End With
                 End If
 
                 iSQL = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
-                If iSQL <> SQL_SUCCESS Then
+                If iSQL <> -1 Then
                     Err.Raise(50000, "NGEPMSystemForms::frmSlidingFeeVerification::SQL", "Database error occurred [iRC = " & Trim(iSQL) & "] when attempting to update a record in the '" & mcTrans.Table & "' table.  Refer to the ODBC Error Log for more details.")
 
                 End If
@@ -346,8 +346,8 @@ Friend Class frmSlidingFeeVerification
                         moTrans(1) = txtEffectiveDate
                         moTrans(2) = txtExpirationDate
                         moTrans(3) = cboSlidingFeeSched
-                        .FormatCol(1) = ngDateReverse
-                        .FormatCol(2) = ngDateReverse
+                        .FormatCol(1) = TransTypeFormat.mmFormatDate
+                        .FormatCol(2) = TransTypeFormat.mmFormatDate
 
                     End With
                 Else
@@ -361,13 +361,13 @@ Friend Class frmSlidingFeeVerification
                         moTrans(1) = txtEffectiveDate
                         moTrans(2) = txtExpirationDate
                         moTrans(3) = cboSlidingFeeSched
-                        .FormatCol(1) = ngDateReverse
-                        .FormatCol(2) = ngDateReverse
+                        .FormatCol(1) = TransTypeFormat.mmFormatDate
+                        .FormatCol(2) = TransTypeFormat.mmFormatDate
                     End With
                 End If
 
                 iSQL = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
-                If iSQL <> SQL_SUCCESS Then
+                If iSQL <> -1 Then
                     Err.Raise(50000, "NGEPMSystemForms::frmSlidingFeeVerification::SQL", "Database error occurred [iRC = " & Trim(iSQL) & "] when attempting to select a record from the '" & mcTrans.Table & "' table.  Refer to the ODBC Error Log for more details.")
                 End If
 
@@ -556,7 +556,7 @@ SQL_Error:
             ' to the minute. A stored schedule that has since expired is not listed.
             .Where = "where delete_ind = 'N' AND " & mcODBC.GetDBDateDiff("n", "eff_date", "GETDATE()", "") & "  >= 0  AND " & mcODBC.GetDBDateDiff("n", "GETDATE()", "exp_date", "") & "  >= 0 " & "AND EXISTS (select 1 from practice_mstr_files pmf where pmf.mstr_file_id = sliding_fee_id AND pmf.practice_id = '" & mcMisc.PracticeID & "')"
             .OrderBy = "order by description"
-            .FormatCol(0) = ngCodeDesc
+            .FormatCol(0) = TransTypeFormat.mmFormatText
 
         End With
 
@@ -660,7 +660,7 @@ SQL_Error:
             End If
         End If
         iRC = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, sSQL, ilCols, ilRows))
-        If iRC <> SQL_SUCCESS Then
+        If iRC <> -1 Then
             Err.Raise(50000, "NGEPMSystemForms::frmSlidingFeeVerification::MMCheckOverlappingDates", "Database error occurred [iRC = " & Trim(iRC) & "] when attempting to select a record from the '" & mcTrans.Table & "' table.  Refer to the ODBC Error Log for more details.")
 
         End If
@@ -694,7 +694,7 @@ MMCheckOverlappingDates_Error:
         If mbForceUnload = True Then
             ' mbForceUnload is only ever set to False in this form, so this branch runs only if
             ' something else sets it.
-            miReturnCode = ngCancel
+            miReturnCode = 3006
         Else
             Try
                 'Check if record has been modified but not saved 
@@ -745,7 +745,7 @@ MMCheckOverlappingDates_Error:
     Private Sub lstFamilyInfo_ItemDblClick(Index As Integer, ColNum As Short, AreaType As Short, Button As Short, Shift As Short) Handles lstFamilyInfo.ItemDblClick
 
         ' Ignores double-clicks outside the data cells.
-        If AreaType <> ngAreaCells Then Exit Sub
+        If AreaType <> GalraNo.Epm.Components.ListBox.ListBoxAreaType.constCellText Then Exit Sub
 
         MMOpenFamilyInfo()
     End Sub
@@ -843,7 +843,7 @@ MMCheckOverlappingDates_Error:
             .EncID = msEncId
             .Go()
             ' The list is reloaded only when the child form reports OK.
-            If .ReturnCode = ngOK Then MMLoadFamilyInfoList()
+            If .ReturnCode = 3011 Then MMLoadFamilyInfoList()
         End With
 
     End Sub
@@ -859,13 +859,13 @@ MMCheckOverlappingDates_Error:
             .HOHPersonID = msHOHPersonID
             ' Columns 4, 5 and 6 of the selected row are eff_date, exp_date and
             ' person_family_info_id, in the order of the SELECT in MMLoadFamilyInfoList.
-            .EffDate = mcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 4, Nothing), ngDateReverse, False)
-            .ExpDate = mcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 5, Nothing), ngDateReverse, False)
-            .PersonFamilyInfoId = mcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 6, Nothing), ngString, False)
+            .EffDate = mcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 4, Nothing), TransTypeFormat.mmFormatDate, False)
+            .ExpDate = mcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 5, Nothing), TransTypeFormat.mmFormatDate, False)
+            .PersonFamilyInfoId = mcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 6, Nothing), TransTypeFormat.mmFormatText, False)
             .DisableSlidingFee = True
             .EncID = msEncId
             .Go()
-            If .ReturnCode = ngOK Then MMLoadFamilyInfoList()
+            If .ReturnCode = 3011 Then MMLoadFamilyInfoList()
         End With
 
     End Sub
@@ -890,11 +890,11 @@ MMCheckOverlappingDates_Error:
             ' only from the HOHPersonID property.
             .Where = "WHERE practice_id = '" & mcMisc.PracticeID & "' and person_id = '" & msHOHPersonID & "' "
             .OrderBy = "ORDER BY a.exp_date"
-            .FormatCol(2) = ngBoolBit
-            .FormatCol(3) = ngDateFullFourDigitYear
-            .FormatCol(4) = ngDateReverse
-            .FormatCol(5) = ngDateReverse
-            .FormatCol(6) = ngDateReverse
+            .FormatCol(2) = TransTypeFormat.mmFormatYesNo
+            .FormatCol(3) = TransTypeFormat.mmFormatDate
+            .FormatCol(4) = TransTypeFormat.mmFormatDate
+            .FormatCol(5) = TransTypeFormat.mmFormatDate
+            .FormatCol(6) = TransTypeFormat.mmFormatDate
         End With
 
         iRC = mcMisc.Process(mcODBC.DBTransMulti(lstFamilyInfo, mcTrans, miNumCols, mlNumRows))

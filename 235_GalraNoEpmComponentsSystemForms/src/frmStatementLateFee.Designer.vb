@@ -109,14 +109,14 @@ Partial Class frmStatementLateFee
     Me.lstSIMS.AutoKeySearch = False
     Me.lstSIMS.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
     Me.lstSIMS.CellEditLimit = -1
-    Me.lstSIMS.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllChar
+    Me.lstSIMS.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
     Me.lstSIMS.HotTracking = False
     Me.lstSIMS.IgnoreSearchEvents = False
     Me.lstSIMS.IsSizing = False
     Me.lstSIMS.Location = New System.Drawing.Point(10, 44)
     Me.lstSIMS.Name = "lstSIMS"
     Me.lstSIMS.Parent = Me.fraSearch
-    Me.lstSIMS.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Align_Far
+    Me.lstSIMS.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Right
     Me.lstSIMS.ScrollTips = False
     Me.lstSIMS.Size = New System.Drawing.Size(140, 173)
     Me.lstSIMS.TabIndex = 21

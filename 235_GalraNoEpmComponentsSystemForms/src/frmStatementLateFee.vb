@@ -195,7 +195,7 @@ Friend Class frmStatementLateFee
       Case mmModeLateFee
         ' Late fee mode saves nothing. The caller reads Status, which Load sets to Cancel, so any
         ' other way of closing reports Cancel.
-        miStatus = CShort(App.ModalResults.mmOK)
+        miStatus = CShort(3011)
     End Select
 
     Me.Close()
@@ -229,7 +229,7 @@ Friend Class frmStatementLateFee
     End Select
     mbDirty = False
     ' SQL LoadPrefs leaves miStatus holding a query result or the days value, so it is reset here.
-    miStatus = CShort(App.ModalResults.mmCancel)
+    miStatus = CShort(3006)
     mbLoading = False
     Cursor.Current = Cursors.Default
   End Sub
@@ -251,7 +251,7 @@ Friend Class frmStatementLateFee
               Cancel = True
               Exit Sub
             Case MsgBoxResult.No
-              miStatus = CShort(App.ModalResults.mmCancel)
+              miStatus = CShort(3006)
               Exit Sub
             Case Else
               cmdOk_Click(cmdOk, New System.EventArgs())
@@ -431,7 +431,7 @@ Friend Class frmStatementLateFee
       .Style = .mmStyleTextList
       .ListItems = 10
       .SearchMode = .mmSearchModeBegin
-      .ColHeaderAppearance = GalraNo.Epm.Components.ListBox.HeaderAppearance.mmHeaderNoChg
+      .ColHeaderAppearance = GalraNo.Epm.Components.ListBox.ListBoxHeaderAppearance.headerNone
       .PreLoad = True
     End With
   End Sub
@@ -573,7 +573,7 @@ Friend Class frmStatementLateFee
             Case 0 'none exist, alert the user and go load the default SIM Lib ID and null out the SIM ID
               lblSIMSelectionMsg.Text = "** The default SIM selected for the late fee no longer exists in the default practice SIM library!"
               lblSIMSelectionMsg.Visible = True
-              msSIMLibID = mcODBC.GetPracticePref(PreferenceKeyID.PracticeDefaultServiceItemLibrary, False)
+              msSIMLibID = mcODBC.GetPracticePref(PreferenceKeyID.mmDefaultSIMLibrary, False)
               msSIMID = Nothing
 
             Case 1 'if one exists load the info for it
@@ -588,14 +588,14 @@ Friend Class frmStatementLateFee
             Case Else 'if it existed more than once (which would happen only due to a data error) just reset to the default and let em know
               lblSIMSelectionMsg.Text = "** Multiple SIM's exist for the late fee SIM!"
               lblSIMSelectionMsg.Visible = True
-              msSIMLibID = mcODBC.GetPracticePref(PreferenceKeyID.PracticeDefaultServiceItemLibrary, False)
+              msSIMLibID = mcODBC.GetPracticePref(PreferenceKeyID.mmDefaultSIMLibrary, False)
               msSIMID = Nothing
           End Select
 
         Else
             ' With no library or no SIM, the practice default library is loaded and the SIM ID is
             ' cleared.
-            msSIMLibID = mcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.PracticeDefaultServiceItemLibrary, False)
+            msSIMLibID = mcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmDefaultSIMLibrary, False)
             msSIMID = Nothing
         End If
 
@@ -718,7 +718,7 @@ Friend Class frmStatementLateFee
     Dim miNumCols As Short, mlNumRows As Integer
     Dim saFormData(,) As String = Nothing
 
-    MITAREXImages.SetupCommandButton(Me.cmdCancel, MITAREXTransType.mmComCancel)
+    MITAREXImages.SetupCommandButton(Me.cmdCancel)
 
 
 
@@ -744,7 +744,7 @@ Friend Class frmStatementLateFee
         ' An empty stored library falls back to the practice default. With no rows, msSIMLibID
         ' keeps whatever the caller set through SIMLibID.
         msSIMLibID = saFormData(1, 1)
-        If msSIMLibID = vbNullString Then msSIMLibID = mcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.PracticeDefaultServiceItemLibrary, False)
+        If msSIMLibID = vbNullString Then msSIMLibID = mcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmDefaultSIMLibrary, False)
 
 
       End If

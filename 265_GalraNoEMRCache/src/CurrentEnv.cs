@@ -11,6 +11,23 @@ namespace GalraNo.EMR.Cache
         public static string practice_id;
         public static string user_id;
 
+        /// <summary>The patient, provider and location the session is on.</summary>
+        public static string person_id;
+        public static string provider_id;
+        public static string location_id;
+
+        /// <summary>The diagnosis code library of the practice (ICD-9 or ICD-10).</summary>
+        public static string diagnosis_code_lib_id;
+
+        /// <summary>The current patient's and the signed-in user's details; set with person_id and user_id.</summary>
+        public static LegacyStructs.PATINFO PatientInfo;
+        public static LegacyStructs.USERINFO UserInfo;
+
+        /// <summary>Whether the chart is shared across the enterprise, the certified (CCHIT) mode is on, and the chart is open for editing.</summary>
+        public static bool bEnterpriseChart;
+        public static bool bCCHIT;
+        public static bool bEditMode;
+
         /// <summary>The provider linked to the signed-in user, as a Guid string; empty when there is none.</summary>
         public static string assigned_provider_id;
 

@@ -588,6 +588,14 @@ Public Enum EnterprisePreferenceKeyID
 	mmEntUDSSchoolBasedHlthCenterRequired = 4104
 	mmEntPatientBalanceAlerts = 4105
 	mmEntMultipleCoPayInd = 4106
+	' Card-payment gateway settings of the enterprise (178 PaymentProcessing): which gateways are on,
+	' the name each is shown by, and the gateway sign-in.
+	CPPEnableTransfirst = 4201
+	CPPEnableInstamed = 4202
+	CPPTransfirstBrandName = 4203
+	CPPInstamedBrandName = 4204
+	CPPTransFirstUserName = 4205
+	CPPTransFirstPassword = 4206
 	mmEntICSPracticeQuickFile = 4107
 	mmEntExternalID = 4108
 	mmEntEMPIUrl = 4109
@@ -708,6 +716,14 @@ Public Enum EnterprisePreferenceKeyID
 	BDW_NTUSER = mmEntImpersonateUserName
 	BDW_NTPASSWORD = mmEntImpersonatePassword
 	BDW_NTDOMAIN = mmEntImpersonateDomain
+	' Search/add/remove lists (144 SearchAddRemove): remove library items of other practices too,
+	' search diagnoses through the coding library, and start service-item searches on all items
+	' rather than the default SIM library.
+	ngeIGNORE_LIBRARY_SECURITY_PRACTICE_LOCK_ID = 4184
+	USE_CODING_LIBRARY = 4185
+	ServiceItemsSearchDefaultSimLibrary = 4186
+	' Alerts may be written for all practices of the enterprise (235 SystemForms alert notes).
+	ngAllowAlertsAllPractices = 4187
 End Enum
 
 ''' <summary>

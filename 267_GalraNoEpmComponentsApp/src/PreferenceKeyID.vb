@@ -681,6 +681,55 @@ Public Enum PreferenceKeyID As Integer
     mmETSaveHist = 1964
     mmETMerchantID = 1965 ' Moved to EpmDB.dbo.SlookupList [Xpe-1987], group 1907 
     mmETRegKeyID = 1966   ' Moved to EpmDB.dbo.SlookupList [Xpe-1987], group 1909 
+    ' Another version's names (178 PaymentProcessing) for the card-payment preferences above: the card
+    ' kinds a practice takes and their default transaction codes; the gateway merchant ID and key, the
+    ' user's over the practice's.
+    PREF_CAN_RCV_VISA_PMT = mmETVisa
+    PREF_CAN_RCV_MC_PMT = mmETMasterCard
+    PREF_CAN_RCV_AMEX_PMT = mmETAmExpress
+    PREF_CAN_RCV_DISC_PMT = mmETDiscover
+    PREF_CAN_RCV_CHECK_PMT = mmETCheck
+    PREF_DTC_DEF_VISA_PMT = mmDefVisaTran
+    PREF_DTC_DEF_MC_PMT = mmDefMstrCrdTran
+    PREF_DTC_DEF_AMEX_PMT = mmDefAmerExpTran
+    PREF_DTC_DEF_DISC_PMT = mmDefDiscoverTran
+    PREF_DTC_DEF_CHECK_PMT = mmDefECheckTran
+    ETTransfirstMerchantID = mmUserMerchantID
+    ETTransfirstRegKey = mmUserRegKeyID
+    ETTransfirstMerchantIDPractice = mmETMerchantID
+    ETTransfirstRegKeyPractice = mmETRegKeyID
+    ' Card payments (178 PaymentProcessing): electronic payments on for the practice's patients and the
+    ' gateway used (0 none, 1 Instamed, 2 Transfirst); a card on file shown; the sales and credits
+    ' allowed per card kind, each with the gateway's transaction message code; the Instamed
+    ' store, terminal and merchant passwords (user's, then practice's).
+    ElectronicTransactionsEnabledForCustomers = 9101
+    ElectronicTransactionsUsed = 9102
+    PREF_ETRAN_CARD_SHOWONFILE = 9103
+    AllowVisaSales = 9104
+    AllowVisaCredits = 9105
+    AllowVisaDebitSales = 9106
+    AllowVisaDebitCredits = 9107
+    AllowMasterCardSales = 9108
+    AllowMasterCardCredits = 9109
+    AllowMasterCardDebitSales = 9110
+    AllowMasterCardDebitCredits = 9111
+    AllowAchSales = 9112
+    ETTransfirstTrxMsgVisa = 9113
+    ETTransfirstTrxMsgVisaCredits = 9114
+    ETTransfirstTrxMsgMastercard = 9115
+    ETTransfirstTrxMsgMCCredits = 9116
+    ETTransfirstTrxMsgMCDebitSales = 9117
+    ETTransfirstTrxMsgMCDebitCredits = 9118
+    ETTransfirstTrxMsgDebitCredits = 9119
+    ETTransfirstTrxMsgECheck = 9120
+    ETInstaMedStoreId = 9121
+    ETInstaMedStoreIdPractice = 9122
+    ETInstaMedTerminalId = 9123
+    ETInstaMedTerminalIdPractice = 9124
+    ETInstamedSwipeMIDPwd = 9125
+    ETInstamedSwipeMIDPwdPractice = 9126
+    ETInstamedNonSwipeMIDPwd = 9127
+    ETInstamedNonSwipeMIDPwdPractice = 9128
 
     ' Add to HospPref - XPE-2316
     mmChargeDerivePOSEncFacility = 1967  ' POS Default from Facility/Practice (Based on Encounter's Facility)
@@ -1254,5 +1303,20 @@ Public Enum PreferenceKeyID As Integer
     AnesthesiaSpecialtyCodeList = 1026
     ' Account numbers in the 3-2-4 pattern take any characters, not only digits (166 SystemSetup).
     Extended_Account_Fields = 1027
+    ' Authorization preferences (180 AuthMaint): edit and warn when an authorization's encounters
+    ' or CPT4 units run low (the warn value is the number left that triggers it), subtract pending
+    ' appointments from an encounter limit, and track appointments pending an authorization.
+    EncEdits = 1028
+    EncWarn = 1029
+    CPTUnitsEdit = 1030
+    CPTUnitsWarn = 1031
+    SUBTRACT_PENDING_ENCOUNTER_FROM_ENCOUNTER_LIMIT = 1032
+    AppointmentTracking = 1033
+    ' The practice's name for mid-level providers, the caption of their search list (144 SearchAddRemove).
+    MidLevelProviderName = 1034
+    ' The practice's appointment interval in minutes, used where resources keep no interval of their own (137 SchedulingMisc).
+    PRACTICE_SCHED_UI_APPT_INTERVAL = 1035
+    ' Significant events (235 SystemForms): Playbook event 195 starts checked for the practice.
+    Playbook_FS = 1036
 
 End Enum

@@ -332,7 +332,7 @@ namespace GalraNo.Engine.EHR.ProviderApprovalQueue
             bool labEnabled = false;
             try
             {
-                labEnabled = m_paqDataAccess.GetLabSignoffRequired(ref providerType);
+                labEnabled = m_paqDataAccess.GetLabSignoffRequired(out providerType);
             }
             catch (Exception ex)
             {
@@ -440,7 +440,7 @@ namespace GalraNo.Engine.EHR.ProviderApprovalQueue
 
         public IEnumerable<string> GetPracticesForProvider(Guid providerId)
         {
-            return m_paqDataAccess.GetPracticesForProvider(providerId);
+            return m_paqDataAccess.GetPracticesForProvider(providerId).Select(p => p.Item1);
         }
 
         public bool IsPatientRestricted(int privacyLevel, string includeInd, string excludeInd)
@@ -1303,7 +1303,7 @@ namespace GalraNo.Engine.EHR.ProviderApprovalQueue
                         DelegateIndicator = orderComment.Delegated,
                         ProviderId = orderComment.ProviderID,
                         CreatedDateTime = orderComment.CreateDateTime.ServerTime,
-                        CreatedTimeZoneId = orderComment.CreateDateTime.ZoneID
+                        CreatedTimeZoneId = orderComment.CreateDateTime.ReferenceId
                     });
                 }
                 // Order comments are reversed so they sit in the same order as the parsed queue

@@ -43,9 +43,31 @@ namespace GalraNo.Interfaces.Common.Remoting
         public DSNSummary DSN { get; private set; }
         public bool IsRunning { get; set; }
         public bool IsValid { get; set; }
+        /// <summary>Whether the agent's class could be loaded (the consoles' name for IsValid).</summary>
+        public bool IsValidClass { get { return IsValid; } set { IsValid = value; } }
         public AgentMetrics Metrics { get; set; }
         /// <summary>When the agent last processed or queued a message.</summary>
         public DateTime LastActivity { get; set; }
+        /// <summary>The agent's recent log text, as the console shows it.</summary>
+        public AgentLog AgentLog { get; set; } = new AgentLog();
+
+        /// <summary>Takes another summary's state (all but the name) into this one.</summary>
+        public void Update(AgentSummary other)
+        {
+            DSN = other.DSN;
+            IsRunning = other.IsRunning;
+            IsValid = other.IsValid;
+            Metrics = other.Metrics;
+            LastActivity = other.LastActivity;
+            AgentLog = other.AgentLog;
+        }
+    }
+
+    /// <summary>An agent's recent log text.</summary>
+    [Serializable]
+    public class AgentLog
+    {
+        public string Log { get; set; } = string.Empty;
     }
 
     /// <summary>Callbacks of the main Rosetta service to a console.</summary>

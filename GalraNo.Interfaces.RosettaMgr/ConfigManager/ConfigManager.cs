@@ -14,7 +14,7 @@ namespace GalraNo.Interfaces.RosettaMgr
     /// given): the interface database, the agents, the e-mail alert set-up and the FTP agents, all
     /// under configuration/rosettaSection. Load reads the file, Save writes it back.
     /// </summary>
-    public class ConfigManager
+    public partial class ConfigManager
     {
         public const string ConfigFileName = "RosettaMgr.Exe.Config";
 

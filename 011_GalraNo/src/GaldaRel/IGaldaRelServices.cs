@@ -324,12 +324,12 @@ namespace GalraNo.GaldaRel
 		/// <summary>
 		/// Fires when a patient is selected.
 		/// </summary>
-		event GaldaRelServices.GaldaRelServicesPatientSelected PatientSelected;
+		event GaldaRelServices.NextMDServicesPatientSelected PatientSelected;
 
         /// <summary>
         /// Fires when an inobx item is selected.
         /// </summary>
-        event GaldaRelServices.GaldaRelServicesInboxItemSelected InboxItemSelected;
+        event GaldaRelServices.NextMDServicesInboxItemSelected InboxItemSelected;
 
 		/// <summary>
 		/// Raises the PatientSelected event.

@@ -31,6 +31,6 @@ namespace GalraNo.Epm.Components.PrintDocuments.Models
         /// <summary>
         /// Body content is carried as a Letter object rather than text.
         /// </summary>
-        public Letter LetterBody { get; set; }
+        public GalraNo.Shared.Letters.Letter LetterBody { get; set; }
     }
 }

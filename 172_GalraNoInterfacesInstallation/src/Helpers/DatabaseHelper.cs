@@ -1,5 +1,5 @@
 using GalraNo.Interfaces.Installation.Contracts.Configuration;
-using GalraNo.Interfaces.RosettaMgr.ConfigManager;
+using static GalraNo.Interfaces.RosettaMgr.ConfigManager;
 
 namespace GalraNo.Interfaces.Installation.Helpers
 {

@@ -1,4 +1,3 @@
-using GalraNo.Hie.Gateway.Contracts.DiscoveryService.DataContracts;
 using System.Net;
 using GalraNo.Interfaces.Common;
 

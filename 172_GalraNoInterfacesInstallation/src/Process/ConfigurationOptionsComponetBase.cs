@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
-using GalraNo.Hie.Gateway.Contracts.DiscoveryService.DataContracts;
+using GalraNo.Interfaces.Common;
 using GalraNo.Interfaces.Installation.Contracts.Configuration;
 using GalraNo.Interfaces.Installation.Contracts.Core;
 using GalraNo.Interfaces.Installation.Contracts.Database;

@@ -49,7 +49,7 @@ namespace GalraNo.Interfaces.Installation.Registry
 			// An empty default makes a missing value and an empty value both count as not
 			// installed.
 			var result = RegistryHelper.ReadStringFromKey(path, HIEGatewayInstallKeyName, string.Empty);
-			return result.Status == OperationStatus.Success && result.ReadValue != string.Empty;
+			return result.Status == RegistryResultStatus.Success && result.ReadValue != string.Empty;
 		}
 	}
 }

@@ -8,7 +8,7 @@ using GalraNo.Interfaces.Installation.Contracts.RosettaConfig;
 using GalraNo.Interfaces.Installation.Contracts.Database;
 using GalraNo.Interfaces.Installation.Contracts.UI;
 using GalraNo.Interfaces.RosettaMgr;
-using GalraNo.Interfaces.RosettaMgr.ConfigManager;
+using static GalraNo.Interfaces.RosettaMgr.ConfigManager;
 
 namespace GalraNo.Interfaces.Installation.UI
 {

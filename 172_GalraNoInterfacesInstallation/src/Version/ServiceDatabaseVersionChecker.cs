@@ -3,7 +3,7 @@ using GalraNo.Interfaces.Installation.Contracts.Database;
 using GalraNo.Interfaces.Installation.Contracts.RosettaConfig;
 using GalraNo.Interfaces.Installation.Contracts.Version;
 using GalraNo.Interfaces.Installation.Helpers;
-using GalraNo.Interfaces.RosettaMgr.ConfigManager;
+using static GalraNo.Interfaces.RosettaMgr.ConfigManager;
 using GalraNo.Interfaces.Installation.Contracts.Configuration;
 
 namespace GalraNo.Interfaces.Installation.Version

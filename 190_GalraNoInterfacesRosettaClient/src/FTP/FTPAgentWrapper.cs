@@ -36,7 +36,7 @@ namespace GalraNo.Interfaces.RosettaClient.FTP
         public FTPMetrics Agentchanged { get => agentchanged; set => agentchanged = value; }
         public List<FTPMetrics> Metrices { get => listMetrices; set => listMetrices = value; }
         public FtpType Type { get { return agentSummary.FtpType; } }
-        public string ServerName {  get { return agentSummary.FtpServer; } }
+        public string ServerName {  get { return agentSummary.FtpRemotePath; } }
         public string FtpOutputPath {  get { return agentSummary.FtpOutputFilePath; } }
 
         public string FtpInputPath {  get { return agentSummary.FtpInputFilePath; } }

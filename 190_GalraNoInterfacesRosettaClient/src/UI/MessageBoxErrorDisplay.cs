@@ -10,7 +10,7 @@ namespace GalraNo.Interfaces.RosettaClient.UI
         /// </summary>
         public void ShowError(string title, string description)
         {
-            MessageBox.Show(title, description, MessageBoxButtons.OK);
+            MessageBox.Show(description, title, MessageBoxButtons.OK);
         }
     }
 }

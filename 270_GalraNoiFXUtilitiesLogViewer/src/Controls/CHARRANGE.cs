@@ -1,7 +1,7 @@
 using System;
 using System.Runtime.InteropServices;
 
-namespace GalraNo.iFX.Utilities.LogViewer.Controls
+namespace GalraNo.Controls.TextBox
 {
     /// <summary>
     /// The character positions to format. A cpMax of -1 means up to the end of the text.

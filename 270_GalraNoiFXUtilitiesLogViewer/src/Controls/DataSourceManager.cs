@@ -1,4 +1,4 @@
-namespace GalraNo.iFX.Utilities.LogViewer.Controls {
+namespace GalraNo.Controls.Grids {
     using System;
     using System.Collections;
     using System.Collections.Generic;

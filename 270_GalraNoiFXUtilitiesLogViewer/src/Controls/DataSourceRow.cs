@@ -1,4 +1,4 @@
-namespace GalraNo.iFX.Utilities.LogViewer.Controls {
+namespace GalraNo.Controls.Grids {
     using System.Collections;
     /// <summary>
     /// Holds one bound item plus its values. Values enter only through Add, so index i is the i-th

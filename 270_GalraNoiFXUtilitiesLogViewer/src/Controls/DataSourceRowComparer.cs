@@ -1,4 +1,4 @@
-namespace GalraNo.iFX.Utilities.LogViewer.Controls {
+namespace GalraNo.Controls.Grids {
     using System.Collections;
     /// <summary>
     /// Orders rows by their bound items using the wrapped comparer. Both arguments must be

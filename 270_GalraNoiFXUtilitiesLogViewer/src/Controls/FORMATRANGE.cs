@@ -1,7 +1,7 @@
 using System;
 using System.Runtime.InteropServices;
 
-namespace GalraNo.iFX.Utilities.LogViewer.Controls
+namespace GalraNo.Controls.TextBox
 {
     /// <summary>
     /// Native print or measure request for a rich edit control. The fields must stay in this order.

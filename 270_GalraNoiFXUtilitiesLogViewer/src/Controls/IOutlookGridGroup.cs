@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 
-namespace GalraNo.iFX.Utilities.LogViewer.Controls
+namespace GalraNo.Controls.Grids
 {
     /// <summary>
     /// One group heading in a grouped grid. It is cloneable, and comparable so that groups can be

@@ -5,13 +5,13 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 
-namespace GalraNo.iFX.Utilities.LogViewer.Controls
+namespace GalraNo.Controls.Grids
 {
     /// <summary>
     /// A DataGridView that shows bound data (BindData) optionally grouped under heading rows by the
     /// column of its GroupTemplate; a click on a heading row collapses or expands its group.
     /// </summary>
-    public class OutlookGrid : DataGridView
+    public partial class OutlookGrid : DataGridView
     {
         private IOutlookGridGroup groupTemplate;
         private DataSourceManager dataSource;

@@ -2,7 +2,7 @@ using System;
 using System.Drawing;
 using System.Windows.Forms;
 
-namespace GalraNo.iFX.Utilities.LogViewer.Controls
+namespace GalraNo.Controls.Grids
 {
     /// <summary>
     /// A row of an OutlookGrid: either a data row or the heading row of a group.

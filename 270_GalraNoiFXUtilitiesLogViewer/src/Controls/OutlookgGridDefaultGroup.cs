@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 
-namespace GalraNo.iFX.Utilities.LogViewer.Controls
+namespace GalraNo.Controls.Grids
 {
     /// <summary>
     /// The plain group of a grouped grid: one group for each distinct value of the grouped column.

@@ -1,7 +1,7 @@
 using System;
 using System.Runtime.InteropServices;
 
-namespace GalraNo.iFX.Utilities.LogViewer.Controls
+namespace GalraNo.Controls.TextBox
 {
     /// <summary>
     /// Four 32-bit edges, in the same field order as the native rectangle.

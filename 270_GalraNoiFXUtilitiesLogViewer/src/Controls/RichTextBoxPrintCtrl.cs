@@ -4,7 +4,7 @@ using System.Drawing.Printing;
 using System.Windows.Forms;
 using System.Runtime.InteropServices;
 
-namespace GalraNo.iFX.Utilities.LogViewer.Controls {
+namespace GalraNo.Controls.TextBox {
     public class RichTextBoxPrintCtrl : RichTextBox {
         // Render the contents of the RichTextBox for printing 
         //	Return the last character printed + 1 (printing start from this point for next page)

@@ -11,7 +11,7 @@ namespace Infragistics.Win
 {
     public enum DefaultableBoolean { Default, True, False }
     public enum Alpha { Default, UseAlphaLevel, Opaque, Transparent }
-    public enum GradientStyle { Default, None, Vertical, Horizontal, VerticalBump, GlassTop50 }
+    public enum GradientStyle { Default, None, Vertical, Horizontal, VerticalBump, GlassTop50, BackwardDiagonal, ForwardDiagonal }
     public enum GradientAlignment { Default, Element, Client, Form }
     public enum HAlign { Default, Left, Center, Right }
     public enum VAlign { Default, Top, Middle, Bottom }
@@ -19,7 +19,7 @@ namespace Infragistics.Win
     public enum ScaleImage { Never, OnlyWhenNeeded, Always }
     public enum HeaderStyle { Default, Standard, WindowsXPCommand, XPThemed }
     public enum EmbeddableElementDisplayStyle { Default, Standard, Office2007, VisualStudio2005, WindowsVista }
-    public enum UIElementButtonStyle { Default, Button, Button3D, Flat, Borderless, Office2007ScrollbarButton }
+    public enum UIElementButtonStyle { Default, Button, Button3D, Flat, Borderless, Office2007ScrollbarButton, Office2003BorderlessButton, Office2007RibbonButton, VisualStudio, VisualStudio2005Button, WindowsVista, WindowsVistaButton, WindowsXPCommandButton }
     public enum UIElementBorderStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised, InsetSoft, RaisedSoft, Rounded1, Rounded4, Etched }
     public enum ButtonDisplayStyle { Always, OnMouseEnter, OnMouseEnterAndFocus, Never }
 

@@ -45,6 +45,8 @@ namespace Infragistics.UltraChart.Shared.Styles
     public enum PieLabelFormat { None, ItemLabel, DataValue, PercentValue, Custom, ItemLabelDataValue }
     public enum AxisItemLabelFormat { None, ItemLabel, DataValue, Custom, ItemLabelDataValue }
     public enum TooltipDisplay { Never, MouseMove, MouseClick }
+    public enum AxisRangeType { Automatic, Custom }
+    public enum GradientStyle { None }
 }
 
 namespace Infragistics.UltraChart.Core.Layers
@@ -87,6 +89,10 @@ namespace Infragistics.UltraChart.Resources.Appearance
     {
         public PaintElementType ElementType { get; set; } = PaintElementType.SolidFill;
         public Color Fill { get; set; } = Color.Empty;
+        public Color Stroke { get; set; } = Color.Empty;
+        public GradientStyle FillGradientStyle { get; set; }
+        public Color FillStopColor { get; set; } = Color.Empty;
+        public int StrokeWidth { get; set; } = 1;
     }
 
     public class Margins { public int Top { get; set; } public int Bottom { get; set; } public int Left { get; set; } public int Right { get; set; } }
@@ -102,6 +108,7 @@ namespace Infragistics.UltraChart.Resources.Appearance
         public LayoutAppearance Layout { get; } = new LayoutAppearance();
         public TextOrientation Orientation { get; set; }
         public bool Visible { get; set; } = true;
+        public void ResetOrientation() { Orientation = TextOrientation.Horizontal; }
     }
 
     public class AxisLabelAppearance
@@ -142,7 +149,15 @@ namespace Infragistics.UltraChart.Resources.Appearance
         public double TickmarkInterval { get; set; }
         public AxisTickStyle TickmarkStyle { get; set; }
         public bool Visible { get; set; } = true;
+        public ScrollScaleAppearance ScrollScale { get; } = new ScrollScaleAppearance();
+        /// <summary>Custom: the value axis runs from RangeMin to RangeMax instead of 0 to the largest value.</summary>
+        public AxisRangeType RangeType { get; set; }
+        public double RangeMin { get; set; }
+        public double RangeMax { get; set; }
     }
+
+    public class ScrollScaleAppearance { public bool Visible { get; set; } public double Scale { get; set; } = 1; public int Width { get; set; } = 10; }
+    public class LineChartAppearance { public int Thickness { get; set; } = 1; }
 
     public class AxisAppearance
     {
@@ -235,6 +250,8 @@ namespace Infragistics.UltraChart.Resources.Appearance
     {
         public string Text { get; set; } = "";
         public Font Font { get; set; }
+        public Color FontColor { get; set; } = Color.Empty;
+        public bool WrapText { get; set; }
         public StringAlignment HorizontalAlign { get; set; }
         public Margins Margins { get; } = new Margins();
         public bool Visible { get; set; } = true;
@@ -286,6 +303,8 @@ namespace Infragistics.UltraChart.Resources.Appearance
         public object DataSource { get; set; }
         public string DataMember { get; set; }
         public int RowLabelsColumn { get; set; } = -1;
+        /// <summary>Each row of the bound table becomes a series and each numeric column an item.</summary>
+        public bool SwapRowsAndColumns { get; set; }
         public bool UseRowLabelsColumn { get; set; }
         public void DataBind() { chart.Bind(DataSource, DataMember); }
         public void SetColumnLabels(string[] labels) { ColumnLabels = labels; chart.Invalidate(); }
@@ -339,7 +358,13 @@ namespace Infragistics.Win.UltraWinChart
         public TitleAppearance TitleBottom { get; } = new TitleAppearance();
         public BorderAppearance Border { get; } = new BorderAppearance();
         public string EmptyChartText { get; set; } = "";
-        public ChartDataAppearance Data { get; }
+        private ChartDataAppearance data;
+        /// <summary>The chart's data settings; set to null, they start afresh.</summary>
+        public ChartDataAppearance Data { get => data; set { data = value ?? new ChartDataAppearance(this); table = null; Invalidate(); } }
+        /// <summary>The user layers, drawn over a column chart in the order UserLayerIndex names them.</summary>
+        public Infragistics.UltraChart.Core.Layers.LayerCollection Layer { get; } = new Infragistics.UltraChart.Core.Layers.LayerCollection();
+        public string[] UserLayerIndex { get; set; }
+        public void InvalidateLayers() { Invalidate(); }
         public PieChartAppearance PieChart { get; set; } = new PieChartAppearance();
         public PieChartAppearance PieChart3D { get; set; } = new PieChartAppearance();
         public DoughnutChartAppearance DoughnutChart { get; set; } = new DoughnutChartAppearance();
@@ -364,10 +389,30 @@ namespace Infragistics.Win.UltraWinChart
                 case DataTable t: table = t; break;
                 case DataView v: table = v.ToTable(); break;
                 case DataSet ds: table = ds.Tables.Count == 0 ? null : !string.IsNullOrEmpty(member) && ds.Tables.Contains(member) ? ds.Tables[member] : ds.Tables[0]; break;
+                case int[,] a:
+                    table = new DataTable();
+                    for (int c = 0; c < a.GetLength(1); c++) table.Columns.Add("Column" + (c + 1), typeof(int));
+                    for (int r = 0; r < a.GetLength(0); r++) table.Rows.Add(Enumerable.Range(0, a.GetLength(1)).Select(c => (object)a[r, c]).ToArray());
+                    break;
                 default: table = null; break;
             }
+            if (table != null && Data.SwapRowsAndColumns) table = Swap(table);
             Invalidate();
         }
+
+        /// <summary>The numeric columns as rows (labelled by column name) and the rows as columns.</summary>
+        private DataTable Swap(DataTable t)
+        {
+            var cols = Enumerable.Range(0, t.Columns.Count).Where(i => IsNumeric(t.Columns[i].DataType)).ToList();
+            var swapped = new DataTable();
+            swapped.Columns.Add("Label", typeof(string));
+            for (int r = 0; r < t.Rows.Count; r++) swapped.Columns.Add("Row" + (r + 1), typeof(double));
+            foreach (int c in cols)
+                swapped.Rows.Add(new object[] { t.Columns[c].ColumnName }.Concat(t.Rows.Cast<DataRow>().Select(row => (object)Number(row[c]))).ToArray());
+            return swapped;
+        }
+
+        public LineChartAppearance LineChart { get; } = new LineChartAppearance();
 
         public void BeginInit() { }
         public void EndInit() { }
@@ -471,7 +516,7 @@ namespace Infragistics.Win.UltraWinChart
             int h = font.Height + title.Margins.Top + title.Margins.Bottom;
             var r = top ? new Rectangle(area.X, area.Y, area.Width, h) : new Rectangle(area.X, area.Bottom - h, area.Width, h);
             var align = title.HorizontalAlign == StringAlignment.Center ? TextFormatFlags.HorizontalCenter : title.HorizontalAlign == StringAlignment.Far ? TextFormatFlags.Right : TextFormatFlags.Left;
-            TextRenderer.DrawText(g, title.Text, font, r, ForeColor, align | TextFormatFlags.VerticalCenter);
+            TextRenderer.DrawText(g, title.Text, font, r, title.FontColor.IsEmpty ? ForeColor : title.FontColor, align | TextFormatFlags.VerticalCenter | (title.WrapText ? TextFormatFlags.WordBreak : 0));
             return top ? new Rectangle(area.X, area.Y + h, area.Width, area.Height - h) : new Rectangle(area.X, area.Y, area.Width, area.Height - h);
         }
 
@@ -557,7 +602,8 @@ namespace Infragistics.Win.UltraWinChart
         private void DrawColumns(Graphics g, Rectangle area, List<int> cols)
         {
             int rows = table.Rows.Count;
-            double max = Math.Max(0.0000001, Enumerable.Range(0, rows).SelectMany(r => cols.Select(c => Number(table.Rows[r][c]))).DefaultIfEmpty(0).Max());
+            double min = 0, max = Math.Max(0.0000001, Enumerable.Range(0, rows).SelectMany(r => cols.Select(c => Number(table.Rows[r][c]))).DefaultIfEmpty(0).Max());
+            if (Axis.Y.RangeType == AxisRangeType.Custom && Axis.Y.RangeMax > Axis.Y.RangeMin) { min = Axis.Y.RangeMin; max = Axis.Y.RangeMax; }
             int left = Axis.Y.Visible ? Math.Max(30, Axis.Y.Extent) : 4, bottom = Axis.X.Visible ? Math.Max(20, Axis.X.Extent) : 4;
             var plot = new Rectangle(area.X + left, area.Y + 4, Math.Max(1, area.Width - left - 4), Math.Max(1, area.Height - bottom - 4));
             g.DrawLine(Pens.Gray, plot.Left, plot.Top, plot.Left, plot.Bottom);
@@ -565,7 +611,7 @@ namespace Infragistics.Win.UltraWinChart
             if (Axis.Y.Visible && Axis.Y.Labels.Visible)
                 for (int t = 0; t <= 4; t++)
                 {
-                    double v = max * t / 4;
+                    double v = min + (max - min) * t / 4;
                     int y = plot.Bottom - plot.Height * t / 4;
                     var text = FormatLabel(Axis.Y.Labels.ItemFormatString, "", v, 0);
                     TextRenderer.DrawText(g, text, Axis.Y.Labels.Font ?? Font, new Rectangle(area.X, y - 8, left - 2, 16), Axis.Y.Labels.FontColor, TextFormatFlags.Right | TextFormatFlags.VerticalCenter);
@@ -577,7 +623,7 @@ namespace Infragistics.Win.UltraWinChart
                 for (int i = 0; i < cols.Count; i++)
                 {
                     double v = Number(table.Rows[r][cols[i]]);
-                    float h = (float)(plot.Height * Math.Max(0, v) / max);
+                    float h = (float)(plot.Height * Math.Max(0, Math.Min(max, v) - min) / (max - min));
                     var rect = new RectangleF(plot.Left + r * group + group * 0.1f + i * bar, plot.Bottom - h, bar, h);
                     using (var b = new SolidBrush(Palette(i))) g.FillRectangle(b, rect);
                     items.Add((new Region(rect), r, cols[i], v));
@@ -585,6 +631,30 @@ namespace Infragistics.Win.UltraWinChart
                 if (Axis.X.Visible && Axis.X.Labels.Visible)
                     TextRenderer.DrawText(g, FormatLabel(Axis.X.Labels.ItemFormatString, RowLabel(r), 0, 0), Axis.X.Labels.Font ?? Font,
                         new Rectangle((int)(plot.Left + r * group), plot.Bottom + 2, (int)group, bottom - 2), Axis.X.Labels.FontColor, TextFormatFlags.HorizontalCenter | TextFormatFlags.EndEllipsis);
+            }
+            DrawLayers(g, plot, rows, min, max);
+        }
+
+        /// <summary>
+        /// Lets each user layer named in UserLayerIndex fill a scene over the plot: its Grid holds the
+        /// axes "X" (0 to the row count) and "Y" (the value range), mapped to the plot's pixels.
+        /// </summary>
+        private void DrawLayers(Graphics g, Rectangle plot, int rows, double min, double max)
+        {
+            if (UserLayerIndex == null) return;
+            foreach (var key in UserLayerIndex)
+            {
+                var layer = Layer[key];
+                if (layer == null) continue;
+                layer.Grid = new Hashtable
+                {
+                    ["X"] = new Infragistics.UltraChart.Core.LinearAxis(0, rows, plot.Left, plot.Right),
+                    ["Y"] = new Infragistics.UltraChart.Core.LinearAxis(min, max, plot.Bottom, plot.Top),
+                };
+                layer.OuterBound = plot;
+                var scene = new Infragistics.UltraChart.Core.SceneGraph();
+                layer.FillSceneGraph(scene);
+                scene.Render(g);
             }
         }
 

@@ -1,5 +1,5 @@
 // Stand-in for the Infragistics WinForms editors (Infragistics.Win.UltraWinEditors): the text
-// editor as a WinForms text box that takes the designer's BeginInit/EndInit.
+// editor as a WinForms text box that takes the designer's BeginInit/EndInit, and the picture box.
 using System.ComponentModel;
 using System.Windows.Forms;
 
@@ -7,6 +7,12 @@ namespace Infragistics.Win.UltraWinEditors
 {
     public class UltraTextEditor : TextBox, ISupportInitialize
     {
+        public Appearance Appearance { get; set; } = new Appearance();
+        public bool AlwaysInEditMode { get; set; }
+        public bool ShowOverflowIndicator { get; set; }
+        /// <summary>The text box's scroll bars, under the editor's name.</summary>
+        public ScrollBars Scrollbars { get => ScrollBars; set => ScrollBars = value; }
+
         public void BeginInit()
         {
         }
@@ -14,5 +20,12 @@ namespace Infragistics.Win.UltraWinEditors
         public void EndInit()
         {
         }
+    }
+
+    public class UltraPictureBox : PictureBox, ISupportInitialize
+    {
+        public System.Drawing.Color BorderShadowColor { get; set; }
+        public void BeginInit() { }
+        public void EndInit() { }
     }
 }

@@ -52,7 +52,7 @@ namespace Infragistics.Win.UltraWinTabControl
 {
     public enum NavigationStyle { Default, NextPreviousControl, NextPreviousControlOrTab, AutoSelect }
     public enum ViewStyle { Default, Standard, Office2003, VisualStudio2005, Office2007 }
-    public enum UltraTabControlStyle { Default, Flat, PropertyPage, PropertyPageFlat, Wizard, Excel, StateButtons, NotePage, NotePageFlat, VisualStudio2005 }
+    public enum UltraTabControlStyle { Default, Flat, PropertyPage, PropertyPageFlat, Wizard, Excel, StateButtons, NotePage, NotePageFlat, VisualStudio2005, BoxedFlat, Office2007Ribbon, Office2010 }
 
     public class TabHeaderAreaUIElement : UIElement
     {
@@ -68,12 +68,15 @@ namespace Infragistics.Win.UltraWinTabControl
 
     public class UltraTab
     {
+        /// <summary>A tab the designer makes, given its page and then added to a control by AddRange.</summary>
+        public UltraTab() { }
+
         internal UltraTab(UltraTabControl owner, string key, string text)
         {
             TabControl = owner; Key = key; Text = text;
             TabPage = new UltraTabPageControl { Tab = this, Dock = DockStyle.Fill, Visible = false };
         }
-        public UltraTabControl TabControl { get; }
+        public UltraTabControl TabControl { get; internal set; }
         public string Key { get; set; }
         public string Text { get => text; set { text = value; TabControl?.Invalidate(); } }
         private string text;
@@ -82,7 +85,10 @@ namespace Infragistics.Win.UltraWinTabControl
         private bool visible = true;
         public bool Enabled { get; set; } = true;
         public Appearance Appearance { get; set; } = new Appearance();
-        public UltraTabPageControl TabPage { get; }
+        public UltraTabPageControl TabPage { get => page; set { page = value; if (page != null) page.Tab = this; } }
+        private UltraTabPageControl page;
+        public Appearance ClientAreaAppearance { get; set; } = new Appearance();
+        public string ToolTipText { get; set; }
         public int Index => TabControl.Tabs.IndexOf(this);
         public bool Selected { get => TabControl.SelectedTab == this; set { if (value) TabControl.SelectedTab = this; } }
         public bool Active => TabControl.ActiveTab == this;
@@ -109,6 +115,20 @@ namespace Infragistics.Win.UltraWinTabControl
             return tab;
         }
         public UltraTab Add(string key) => Add(key, key);
+        /// <summary>Adds tabs made with their pages (the designer's way).</summary>
+        public void AddRange(UltraTab[] tabs)
+        {
+            foreach (var tab in tabs)
+            {
+                tab.TabControl = owner;
+                if (tab.TabPage == null) tab.TabPage = new UltraTabPageControl();
+                tab.TabPage.Visible = false;
+                list.Add(tab);
+                if (!owner.Controls.Contains(tab.TabPage)) owner.Controls.Add(tab.TabPage);
+            }
+            if (owner.SelectedTab == null && list.Count > 0) owner.SelectedTab = list[0];
+            owner.Invalidate();
+        }
         public void RemoveAt(int index)
         {
             var tab = list[index];

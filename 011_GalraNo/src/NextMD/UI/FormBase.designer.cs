@@ -28,8 +28,8 @@ namespace GalraNo.NextMD.UI
         private void InitializeComponent()
         {
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(GalraNo.NextMD.UI.FormBase));
-            this.m_sSaveChangesPrompt = new GalraNo.NextMD.UI.LocalizableString();
-            this.m_sCloseWithOutChartPrompt = new GalraNo.NextMD.UI.LocalizableString();
+            this.m_sSaveChangesPrompt = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sCloseWithOutChartPrompt = new GalraNo.GaldaRel.UI.LocalizableString();
             this.SuspendLayout();
             // 
             // m_sSaveChangesPrompt
@@ -54,7 +54,7 @@ namespace GalraNo.NextMD.UI
 
         #endregion
 
-        private GalraNo.NextMD.UI.LocalizableString m_sSaveChangesPrompt;
-        private GalraNo.NextMD.UI.LocalizableString m_sCloseWithOutChartPrompt;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sSaveChangesPrompt;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sCloseWithOutChartPrompt;
     }
 }

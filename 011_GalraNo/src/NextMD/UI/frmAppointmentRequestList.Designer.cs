@@ -43,8 +43,8 @@ namespace GalraNo.NextMD.UI
             this.m_colPatientName = ((System.Windows.Forms.DataGridViewTextBoxColumn)(new System.Windows.Forms.DataGridViewTextBoxColumn()));
             this.m_colReason = ((System.Windows.Forms.DataGridViewTextBoxColumn)(new System.Windows.Forms.DataGridViewTextBoxColumn()));
             this.m_pnlFormFill = new System.Windows.Forms.Panel();
-            this.m_sAnyProvider = new GalraNo.NextMD.UI.LocalizableString();
-            this.m_sNoProviderRequested = new GalraNo.NextMD.UI.LocalizableString();
+            this.m_sAnyProvider = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sNoProviderRequested = new GalraNo.GaldaRel.UI.LocalizableString();
             this.m_tmrAutoRefresh = new System.Windows.Forms.Timer(this.components);
             this.m_Splitter.Panel1.SuspendLayout();
             this.m_Splitter.Panel2.SuspendLayout();

@@ -14,7 +14,7 @@ using GalraNo.NextMD.Managers;
 
 namespace GalraNo.NextMD.UI
 {
-	internal sealed partial class ocxProviderList : GalraNo.NextMD.UI.ocxUserControlBase
+	internal sealed partial class ocxProviderList : ocxUserControlBase
 	{
 		private const int IMG_FLASHLIGHT = 0;
 		private const int IMG_HIDDEN = 1;
@@ -573,7 +573,7 @@ namespace GalraNo.NextMD.UI
 		}
 	}
 
-	internal sealed partial class ocxProviderList : GalraNo.NextMD.UI.ocxUserControlBase
+	internal sealed partial class ocxProviderList : ocxUserControlBase
 	{
 		class ListViewItemData
 		{

@@ -938,7 +938,7 @@ namespace GalraNo.NextMD.Models
             List<EPMResources> result = new List<EPMResources>();
             if (resourceNodes == null || resourceNodes.Length == 0)
                 return null;
-            Managers.EPMMastersManager manager = new Managers.EPMMastersManager();
+            EPMMastersManager manager = new EPMMastersManager();
             EPMResources[] resources = null;
             foreach (var node in resourceNodes)
             {
@@ -952,7 +952,7 @@ namespace GalraNo.NextMD.Models
             List<EPMEvents> result = new List<EPMEvents>();
             if (eventNodes == null || eventNodes.Length == 0)
                 return null;
-            Managers.EPMMastersManager manager = new Managers.EPMMastersManager();
+            EPMMastersManager manager = new EPMMastersManager();
             EPMEvents evt = null;
             foreach (var node in eventNodes)
             {

@@ -49,7 +49,7 @@ namespace GalraNo.GaldaRel.UI
         {
             get
             {
-                GalraNo.GaldaRel.Messages.GlobalOptionsConfig oInfo = new GlobalOptionsConfig(m_DBName, "DEFAULT");
+                GalraNo.GaldaRel.GlobalOptionsConfig oInfo = new GlobalOptionsConfig(m_DBName, "DEFAULT");
                 oInfo.IncludePatientDiagnosis = m_IncludePatientDiagnosis;
                 oInfo.IncludeCareGuideLines = m_IncludeCareGuideLines;
                 return oInfo;
@@ -68,7 +68,7 @@ namespace GalraNo.GaldaRel.UI
 
                 // The setter both checks the matching radio button and updates the flag, so the UI
                 // and CurrentInfo agree after loading.
-                GalraNo.GaldaRel.Messages.GlobalOptionsConfig oInfo = (GalraNo.GaldaRel.Messages.GlobalOptionsConfig)value;
+                GalraNo.GaldaRel.GlobalOptionsConfig oInfo = (GalraNo.GaldaRel.GlobalOptionsConfig)value;
 
                 if (oInfo.IncludePatientDiagnosis == true)
                 {

@@ -29,7 +29,7 @@ namespace GalraNo.GaldaRel.UI
         private void InitializeComponent()
         {
             this.m_pnlFill = new System.Windows.Forms.Panel();
-            this.m_ctlContactInfo = new GalraNo.GaldaRel.UI.ocxPluginSettings();
+            this.m_ctlContactInfo = new GalraNo.NextMD.UI.ocxPluginSettings();
             this.splitContainer1 = new System.Windows.Forms.SplitContainer();
             this.m_pnlButtons = new System.Windows.Forms.Panel();
             this.m_prBar = new System.Windows.Forms.ProgressBar();

@@ -29,7 +29,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// Any failure while building the audit context is swallowed, so the result always comes
         /// from the base processing and auditing can never fail the message.
         /// </summary>
-        protected override bool ClientMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ClientMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool bResult = base.ClientMessageSpecificProcessing(cdb);
             try
@@ -56,7 +56,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// Returns false when the person or the account is missing; in that case no enrollment is
         /// ever created, because this handler only appends practices and never creates accounts.
         /// </summary>
-        protected override bool ServerMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool bResult = false;
 

@@ -18,7 +18,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         {
         }
 
-        protected override bool ClientMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ClientMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             
             bool success = true;

@@ -23,7 +23,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
             : base(ref cfg, ref msg, isPartOfBulkMessage, "Auto Enrollment")
         { }
 
-        protected override bool ClientMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ClientMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool bResult = base.ClientMessageSpecificProcessing(cdb);
             try
@@ -48,7 +48,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// Returns false when the user name is taken, and also when Save fails; in either case
         /// PostProcessClientMessage records the enrollment as failed.
         /// </summary>
-        protected override bool ServerMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool bResult = false;
 
@@ -104,7 +104,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// The enrollment status is written as 1 on success and -1 on failure, so the record always
         /// ends with an outcome unless the status update itself throws.
         /// </summary>
-        public override bool PostProcessClientMessage(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb,
+        public override bool PostProcessClientMessage(GalraNo.NextMD.Data.ClientDatabaseConnection cdb,
             bool WasTransSuccessful, string success_msg, bool deleteMessage)
         {
             bool bResult = true;

@@ -415,7 +415,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// On success the base sees m_InformationMessage, which the client-side catch clears,
         /// instead of the raw reply.
         /// </summary>
-        public override bool PostProcessServerMessage(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb, bool WasTransSuccessful, string success_msg)
+        public override bool PostProcessServerMessage(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, bool WasTransSuccessful, string success_msg)
         {
             bool result = true;
             if (WasTransSuccessful)

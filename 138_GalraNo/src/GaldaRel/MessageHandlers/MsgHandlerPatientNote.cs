@@ -43,7 +43,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         #endregion
 
         #region Overrides ProcessMessageClient
-        public override bool PreProcessClientMessage(NMD.ClientDatabaseConnection cdb)
+        public override bool PreProcessClientMessage(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool procRes = true;
             try
@@ -117,7 +117,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
             return procRes;
         }
 
-        private bool TryEMRConvertion(NMD.ClientDatabaseConnection cdb)
+        private bool TryEMRConvertion(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool retVal = false;
             MemoryStream docData = null;
@@ -267,7 +267,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         }
 
 
-        protected override bool ServerMessageSpecificProcessing(NMD.ClientDatabaseConnection cdb)
+        protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool procRes = true;
             try
@@ -341,7 +341,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
             return procRes;
         }
 
-        protected override bool ServerMessageSpecificProcessing(NMD.ClientDatabaseConnection cdb)
+        protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool procRes = true;
 
@@ -477,7 +477,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
             return procRes;
         }
 
-        private bool SendPatientDocEmailNotification(NMD.ClientDatabaseConnection cdb)
+        private bool SendPatientDocEmailNotification(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool ret = true;
 

@@ -24,7 +24,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
     [MessageProcessorClassCategory(MessageProcessorProductCategory.MDMDIServer)]
     public class PartialCCDHandler : MessageProcessorBase<PHRDocument>
     {
-        protected override bool ServerMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool result = true;
             try

@@ -39,12 +39,12 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// </summary>
         /// <param name="cdb">client database connection</param>
         /// <returns>true upon success, otherwise false</returns>
-        protected override bool ServerMessageSpecificProcessing(Data.ClientDatabaseConnection cdb)
+        protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             // Works on a copy of the connection so that the handler's own statements run on their
             // own object. Each task below opens a further copy, because the background tasks run
             // alongside this thread.
-            using (Data.ClientDatabaseConnection cdb1 = new Data.ClientDatabaseConnection(cdb))
+            using (GalraNo.NextMD.Data.ClientDatabaseConnection cdb1 = new GalraNo.NextMD.Data.ClientDatabaseConnection(cdb))
             {
                 // Becomes true only when the base step succeeds and the portal call in the
                 // continuation completes. Every other path returns false.
@@ -125,7 +125,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
                                             "Error fetching illegal characters pattern from config: " + ex.Message);
                                     }
 
-                                    using (Data.ClientDatabaseConnection taskCdb = new Data.ClientDatabaseConnection(cdb))
+                                    using (GalraNo.NextMD.Data.ClientDatabaseConnection taskCdb = new GalraNo.NextMD.Data.ClientDatabaseConnection(cdb))
                                     {
                                         string ccdDoc = m_GalraNoObject.Content;
                                         string lastname = string.Empty, firstname = string.Empty, dateOfBirth = string.Empty,
@@ -273,7 +273,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
                             {
                                 try
                                 {
-                                    using (Data.ClientDatabaseConnection auditCdb = new Data.ClientDatabaseConnection(cdb))
+                                    using (GalraNo.NextMD.Data.ClientDatabaseConnection auditCdb = new GalraNo.NextMD.Data.ClientDatabaseConnection(cdb))
                                     {
                                         AuditMessage audit = new AuditMessage()
                                         {
@@ -323,7 +323,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// Marks both the request and the document as failed and deleted. Save errors are only
         /// logged, so the caller never sees a throw from here.
         /// </summary>
-        private void UpdateErrorMessage(Data.ClientDatabaseConnection cdb, PHR.PHRRequest request, PHR.PHRDocument document,
+        private void UpdateErrorMessage(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, PHR.PHRRequest request, PHR.PHRDocument document,
                                         string errorMsg)
         {
             try

@@ -63,7 +63,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// Only the audit context is set here; no enrollment event is audited for a self-enrollment
         /// request.
         /// </summary>
-        protected override bool ClientMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ClientMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool bResult = base.ClientMessageSpecificProcessing(cdb);
             try

@@ -28,7 +28,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// and a denied one gets the denied template. If the person is not found, a denial is still
         /// sent using the contact details from the original request.
         /// </summary>
-        protected override bool ServerMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool bResult = true;
             bool bEmailsSentFromEnrollment = false;

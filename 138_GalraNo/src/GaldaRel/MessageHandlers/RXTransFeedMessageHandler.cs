@@ -29,7 +29,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         }
 
         // We want to add our own twist on how we save this object
-        protected override bool ServerMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool bResult = true;
             try

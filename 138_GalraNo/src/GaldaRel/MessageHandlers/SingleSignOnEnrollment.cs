@@ -23,7 +23,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
             : base(ref cfg, ref msg, isPartOfBulkMessage, "Single Sign-On Enrollment")
         { }
 
-        protected override bool ClientMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ClientMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool bResult = base.ClientMessageSpecificProcessing(cdb);
             try
@@ -43,7 +43,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
 
             return bResult;
         }
-        public override bool PostProcessClientMessage(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb, bool WasTransSuccessful, string success_msg, bool deleteMessage)
+        public override bool PostProcessClientMessage(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, bool WasTransSuccessful, string success_msg, bool deleteMessage)
         {
             bool bResult = true;
 
@@ -73,7 +73,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
             return bResult;
         }
 
-        protected override bool ServerMessageSpecificProcessing(GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb)
+        protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
             bool bResult = false;
 

@@ -85,7 +85,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
 		/// </summary>
 		/// <param name="cdb"></param>
 		/// <returns></returns>
-		protected override bool ServerMessageSpecificProcessing( GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb )
+		protected override bool ServerMessageSpecificProcessing( GalraNo.NextMD.Data.ClientDatabaseConnection cdb )
 		{
 			bool retVal = base.ServerMessageSpecificProcessing( cdb );
 

@@ -11,8 +11,8 @@ namespace GalraNo.NextMD.MessageHandlers
 	#region SystemLevelPingMessageUnitTest
 	public sealed class SystemLevelPingMessageUnitTest : AutomatedTestBase
 	{
-		public SystemLevelPingMessageUnitTest(GalraNo.NextMD.Data.OdbcDataSource clientDsn
-			                                 , GalraNo.NextMD.Data.OdbcDataSource serverDsn
+		public SystemLevelPingMessageUnitTest(GalraNo.GaldaRel.Data.OdbcDataSource clientDsn
+			                                 , GalraNo.GaldaRel.Data.OdbcDataSource serverDsn
 								, MessageHandler handler
 								, iQueueProcessorConfig cfgServer
 								, iQueueProcessorConfig cfgClient)
@@ -104,8 +104,8 @@ namespace GalraNo.NextMD.MessageHandlers
 	/// </summary>
 	public sealed class SystemLevelPingMessageUnitTest2 : AutomatedTestBase
 	{
-		public SystemLevelPingMessageUnitTest2(GalraNo.NextMD.Data.OdbcDataSource clientDsn
-			                                 , GalraNo.NextMD.Data.OdbcDataSource serverDsn
+		public SystemLevelPingMessageUnitTest2(GalraNo.GaldaRel.Data.OdbcDataSource clientDsn
+			                                 , GalraNo.GaldaRel.Data.OdbcDataSource serverDsn
 								, MessageHandler handler
 								, iQueueProcessorConfig cfgServer
 								, iQueueProcessorConfig cfgClient)

@@ -28,9 +28,9 @@ namespace GalraNo.Interfaces.Installation.Contracts.Configuration
             this.SelectedMainServiceName = string.Empty;
             // The starting configuration and assembly version is 5.7, matching the
             // UpgradeFromFiveSeven path whose flag starts false.
-            this.StartConfigVersion = new Version(5,7);
+            this.StartConfigVersion = new System.Version(5,7);
             this.StartConfigMinorVersion = 0;
-            this.StartAssemblyVersion = new Version(5,7);
+            this.StartAssemblyVersion = new System.Version(5,7);
             this.InstanceNumber = 1;
             this.ShouldCreateDesktopShortcuts = false;
 
@@ -185,7 +185,7 @@ namespace GalraNo.Interfaces.Installation.Contracts.Configuration
         /// <summary>
         /// Depicts the config version being read in.
         /// </summary>
-        public Version StartConfigVersion { get; set; }
+        public System.Version StartConfigVersion { get; set; }
 
         /// <summary>
         /// Gets or sets the minor version of the configuration.
@@ -195,7 +195,7 @@ namespace GalraNo.Interfaces.Installation.Contracts.Configuration
         /// <summary>
         /// Depicts the assembly version used to build the configuration division.
         /// </summary>
-        public Version StartAssemblyVersion { get; set; }
+        public System.Version StartAssemblyVersion { get; set; }
 
         public DatabaseConnectionInfo DatabaseConnection { get; set; }
 

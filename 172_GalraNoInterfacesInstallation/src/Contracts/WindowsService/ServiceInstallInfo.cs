@@ -2,6 +2,7 @@ namespace GalraNo.Interfaces.Installation.Contracts.WindowsService
 {
     using System.Collections.Generic;
 
+    using GalraNo.Interfaces.Common;
     using GalraNo.Interfaces.Installation.Contracts.Configuration;
 
     /// <summary>

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Net;
 using GalraNo.Hie.Configuration;
 using GalraNo.Hie.Configuration.ConfigProviders;
-using GalraNo.Hie.Gateway.Contracts.DiscoveryService.DataContracts;
 using GalraNo.Interfaces.Common;
 using GalraNo.Interfaces.Installation.Config;
 using GalraNo.Interfaces.Installation.Contracts.Configuration;
@@ -68,7 +67,7 @@ namespace GalraNo.Interfaces.Installation.Process.Install
                 // Success, warning with success and ignored error with warning success let the
                 // install go on; every other upgrade status stops it and returns the rendered
                 // report as the error.
-                if (upgradeResult.Status != UpgradeResult.UpgradeResultStatus.Success && upgradeResult.Status != UpgradeResult.UpgradeResultStatus.WarningWithSuccess && upgradeResult.Status != UpgradeResult.UpgradeResultStatus.ErrorIgnoredWithWarningSuccess)
+                if (upgradeResult.Status != UpgradeResult.UpgradeResultStatus.Success && upgradeResult.Status != UpgradeResult.UpgradeResultStatus.SuccessWithWarnings && upgradeResult.Status != UpgradeResult.UpgradeResultStatus.ErrorIgnoredWithWarningSuccess)
                 {
                     return new OperationResult
                     {

@@ -72,6 +72,7 @@ namespace GalraNo.Interfaces.Installation.Process.Install
                     HIECommandLineHelper.CreateCommandLineArguments(
                         environment,
                         HIEInstallMode.Install,
+                        string.Empty,
                         Configuration.DatabaseConnection.Server,
                         Configuration.DatabaseConnection.Database,
                         Configuration.DatabaseConnection.Username,
@@ -111,7 +112,8 @@ namespace GalraNo.Interfaces.Installation.Process.Install
                     HIECommandLineHelper.CreateHIEInstallerPath(FileSystemManager.GetCurrentDirectory()),
                     HIECommandLineHelper.CreateCommandLineArguments(
                         environment,
-                        HIEInstallMode.Uninstall));
+                        HIEInstallMode.Uninstall,
+                        string.Empty));
 
                 // A failed uninstall is reported as a Failure result instead of being thrown, and
                 // InstallProcessRun stays true.

@@ -85,7 +85,7 @@ namespace GalraNo.Interfaces.Installation.Process.Install
             var result = ClientIdRepository.GetClientId();
             // A failed read is stored as an empty string, so a revert after a missing key writes
             // an empty value and does not remove the key.
-            OriginalValue = result.Status == RegistryOperationStatus.Success ? result.ReadValue : string.Empty;
+            OriginalValue = result.Status == RegistryResultStatus.Success ? result.ReadValue : string.Empty;
         }
 
         private OperationResult ChangeValue()
@@ -111,7 +111,7 @@ namespace GalraNo.Interfaces.Installation.Process.Install
             var result = ClientIdRepository.SetClientId(newValue);
             // Any status other than Success becomes a failure carrying the repository's own error
             // text.
-            if (result.Status != RegistryOperationStatus.Success)
+            if (result.Status != RegistryResultStatus.Success)
             {
                 return
                     new OperationResult()

@@ -21,7 +21,7 @@ namespace GalraNo.Interfaces.Installation.Process.Update
         /// A Version built from two parts has Build and Revision of -1, so only a config recorded
         /// exactly as 5.8 matches, not 5.8.0 or 5.8.2.
         /// </summary>
-        private Version ambiguousVersion = new Version(5, 8);
+        private System.Version ambiguousVersion = new System.Version(5, 8);
 
         public FiveEightTwoConfigComponent(IRosettaConfigVersionRepositoryFactory versionFactory, IXDocumentRepository documentRepository)
         {
@@ -82,18 +82,18 @@ namespace GalraNo.Interfaces.Installation.Process.Update
             return (Configuration.StartConfigVersion == ambiguousVersion);
         }
 
-        private Version GetCorrectVersionFromAssembly()
+        private System.Version GetCorrectVersionFromAssembly()
         {
             return CleanAssemblyVersion(Configuration.StartAssemblyVersion);
         }
 
-        private Version CleanAssemblyVersion(Version version)
+        private System.Version CleanAssemblyVersion(System.Version version)
         {
             // Drops the revision, e.g. assembly 5.8.2.1234 becomes 5.8.2.
-            return new Version(version.Major, version.Minor, version.Build);
+            return new System.Version(version.Major, version.Minor, version.Build);
         }
 
-        private void SetConfigVersion(Version version)
+        private void SetConfigVersion(System.Version version)
         {
             LoadConfigFile();
             UpdateConfigFile(version);
@@ -122,7 +122,7 @@ namespace GalraNo.Interfaces.Installation.Process.Update
         /// Changes the in-memory document through the version repository, then writes it back to
         /// the same path it was loaded from.
         /// </summary>
-        private void UpdateConfigFile(Version version)
+        private void UpdateConfigFile(System.Version version)
         {
             var configRepository = GetConfigVersionRepository();
             configRepository.SetCodebaseVersion(version);

@@ -105,7 +105,7 @@ namespace GalraNo.Interfaces.Installation.Process.Update
             {
                 UpdateProgress("Backing Up Current Version...");
 
-                IFileListCopier fileCopier = CopierFactory.GetFileCopier(Config, UpdateAction.BackingUp);
+                IFileListCopier fileCopier = CopierFactory.GetFileCopier(Config, UpdateAction.BackingUpExistingFiles);
                 FileListActionResult copyFileResult = fileCopier.Copy();
 
                 return new OperationResult

@@ -1,5 +1,4 @@
 using System;
-using GalraNo.Hie.Gateway.Contracts.DiscoveryService.DataContracts;
 using GalraNo.Interfaces.Installation.Contracts.Process;
 using GalraNo.Interfaces.Installation.Contracts.Database;
 using GalraNo.Interfaces.Installation.Contracts.Core;

@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Windows.Forms;
-using RosettaEntity;
+using static GalraNo.Interfaces.RosettaClient.RosettaEntity;
 using GalraNo.Interfaces.Common.FTP;
 using GalraNo.Interfaces.Common.Remoting;
 using GalraNo.Interfaces.RosettaClient.Service;

@@ -12,7 +12,7 @@ using GalraNo.NextMD.UI.Properties;
 
 namespace GalraNo.NextMD.UI.Plugins 
 {
-	internal class InboxEnrollments : InboxPluginBase, GalraNo.NextMD.UI.IServiceConsumer, System.IServiceProvider
+	internal class InboxEnrollments : InboxPluginBase, IServiceConsumer, System.IServiceProvider
 	{
 		#region Private Variables
 		private bool m_AutoRefreshEnabled;
@@ -59,7 +59,7 @@ namespace GalraNo.NextMD.UI.Plugins
 		#endregion
 		#region IServiceConsumer Members
 		private System.IServiceProvider m_ServiceProvider;
-		System.IServiceProvider GalraNo.NextMD.UI.IServiceConsumer.ServiceProvider
+		System.IServiceProvider IServiceConsumer.ServiceProvider
 		{
 			get { return m_ServiceProvider; }
 			set { m_ServiceProvider = value; }

@@ -31,11 +31,11 @@ namespace GalraNo.NextMD.UI.Plugins
             components = new System.ComponentModel.Container();
             this.m_ocxScheduledMsgs = new GalraNo.NextMD.UI.Plugins.ocxCommMsgsGrid();
             this.m_mnuRefresh = new System.Windows.Forms.ToolStripMenuItem();
-            this.m_sNotNextMDPatient = new GalraNo.NextMD.UI.LocalizableString();
+            this.m_sNotNextMDPatient = new GalraNo.GaldaRel.UI.LocalizableString();
             this.m_mnuGridExtensions = new System.Windows.Forms.ContextMenuStrip(this.components);
             this.deleteDraftToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
-            this.m_sDeleteSingleMsg = new GalraNo.NextMD.UI.LocalizableString();
-            this.m_sDeleteMultiMsg = new GalraNo.NextMD.UI.LocalizableString();
+            this.m_sDeleteSingleMsg = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sDeleteMultiMsg = new GalraNo.GaldaRel.UI.LocalizableString();
             ((System.ComponentModel.ISupportInitialize)(this.m_ocxScheduledMsgs)).BeginInit();
             this.m_mnuGridExtensions.SuspendLayout();
             this.SuspendLayout();
@@ -121,10 +121,10 @@ namespace GalraNo.NextMD.UI.Plugins
 
         private ocxCommMsgsGrid m_ocxScheduledMsgs;
         private System.Windows.Forms.ToolStripMenuItem m_mnuRefresh;
-        private GalraNo.NextMD.UI.LocalizableString m_sNotNextMDPatient;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sNotNextMDPatient;
         private new System.Windows.Forms.ContextMenuStrip m_mnuGridExtensions;
         private System.Windows.Forms.ToolStripMenuItem deleteDraftToolStripMenuItem;
-        private GalraNo.NextMD.UI.LocalizableString m_sDeleteSingleMsg;
-        private GalraNo.NextMD.UI.LocalizableString m_sDeleteMultiMsg;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteSingleMsg;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteMultiMsg;
     }
 }

@@ -8,7 +8,7 @@ using System.Xml.Serialization;
 
 using GalraNo.Core.ExceptionHandling;
 using GalraNo.Data;
-using GalraNo.Data.DBCommand;
+using static GalraNo.Data.DBCommand;
 using GalraNo.GaldaRel.Attributes;
 using GalraNo.GaldaRel.Appointments;
 using GalraNo.GaldaRel.Communications;

@@ -12,8 +12,8 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
         private System.Windows.Forms.ToolStripMenuItem m_mnuRefresh;
         private System.Windows.Forms.ToolStripMenuItem deleteDraftToolStripMenuItem;
 
-        private GalraNo.GaldaRel.MessageBox.LocalizableString m_sDeleteSingleMsg;
-        private GalraNo.GaldaRel.MessageBox.LocalizableString m_sDeleteMultiMsg;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteSingleMsg;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteMultiMsg;
 
         /// <summary> 
         /// Clean up any resources being used.
@@ -41,8 +41,8 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
             this.m_mnuGridExtensions = new System.Windows.Forms.ContextMenuStrip(this.components);
             this.m_mnuRefresh = new System.Windows.Forms.ToolStripMenuItem();
             this.deleteDraftToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
-            this.m_sDeleteSingleMsg = new GalraNo.GaldaRel.MessageBox.LocalizableString();
-            this.m_sDeleteMultiMsg = new GalraNo.GaldaRel.MessageBox.LocalizableString();
+            this.m_sDeleteSingleMsg = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sDeleteMultiMsg = new GalraNo.GaldaRel.UI.LocalizableString();
             ((System.ComponentModel.ISupportInitialize)(this.m_ocxCommMsgsGrid)).BeginInit();
             this.m_mnuGridExtensions.SuspendLayout();
             this.SuspendLayout();

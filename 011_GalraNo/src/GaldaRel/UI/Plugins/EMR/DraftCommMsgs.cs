@@ -15,7 +15,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
 {
    
 
-    internal class DraftCommMsgs : InboxPluginBase
+    internal partial class DraftCommMsgs : InboxPluginBase
     {
         public event InboxPluginBaseRefreshEvent OnDataRefresh;
 

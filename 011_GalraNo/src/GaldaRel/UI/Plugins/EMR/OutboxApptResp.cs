@@ -482,10 +482,10 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
             this.m_mnuOpen = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuRefresh = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuDelete = new System.Windows.Forms.ToolStripMenuItem();
-            this.m_sNoMsgText = new GalraNo.GaldaRel.LocalizableString();
-            this.m_sDeleteMsgSingle = new GalraNo.GaldaRel.LocalizableString();
-            this.m_sDeleteMsgMulti = new GalraNo.GaldaRel.LocalizableString();
-            this.m_sDeleteRestrictedMsg = new GalraNo.GaldaRel.LocalizableString();
+            this.m_sNoMsgText = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sDeleteMsgSingle = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sDeleteMsgMulti = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sDeleteRestrictedMsg = new GalraNo.GaldaRel.UI.LocalizableString();
             ((System.ComponentModel.ISupportInitialize)(this.m_ocxApptResponseGrid)).BeginInit();
             this.m_Menu.SuspendLayout();
             this.SuspendLayout();
@@ -581,9 +581,9 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
         private System.Windows.Forms.ToolStripMenuItem m_mnuRefresh;
         private System.Windows.Forms.ToolStripMenuItem m_mnuDelete;
         private System.Windows.Forms.ToolStripMenuItem m_mnuOpen;
-        private GalraNo.GaldaRel.LocalizableString m_sNoMsgText;
-        private GalraNo.GaldaRel.LocalizableString m_sDeleteMsgSingle;
-        private GalraNo.GaldaRel.LocalizableString m_sDeleteMsgMulti;
-        private GalraNo.GaldaRel.LocalizableString m_sDeleteRestrictedMsg;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sNoMsgText;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteMsgSingle;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteMsgMulti;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteRestrictedMsg;
     }
 }

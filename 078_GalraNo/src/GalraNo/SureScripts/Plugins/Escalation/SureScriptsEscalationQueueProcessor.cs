@@ -39,7 +39,7 @@ namespace GalraNo.SureScripts.Plugins.Escalation
 		}
 		#endregion
 
-		private GalraNo.NextMD.Data.OdbcDataSource m_dsn;
+		private OdbcDataSource m_dsn;
 		private int miUserID = 0;
 		private string msWebServiceURL;
 		private int miWebServiceTimeout;
@@ -52,7 +52,7 @@ namespace GalraNo.SureScripts.Plugins.Escalation
 		/// Opens a connection in the constructor to read the eRx user ID. That ID is then used as
 		/// created_by and modified_by on every write.
 		/// </summary>
-		public SureScriptsEscalationQueueProcessor(GalraNo.NextMD.Data.OdbcDataSource dsn, SureScriptsERXEscalationConfig Config, SureScriptsERXEscalationQueue parent, ProcessorLog EscalationLog)
+		public SureScriptsEscalationQueueProcessor(OdbcDataSource dsn, SureScriptsERXEscalationConfig Config, SureScriptsERXEscalationQueue parent, ProcessorLog EscalationLog)
 		{
 			SiteId = Config.SiteID;
 			msProxyAddress = Config.ServerProxyServerAddress;
@@ -87,7 +87,7 @@ namespace GalraNo.SureScripts.Plugins.Escalation
 				EscalationLog.CatchHandler(eEx, sFunction);
 
 				//Safe call to update UI
-				mParent.FireTransCompleteEvent(sMessage, GalraNo.NextMD.Messages.enumQueueProcessorMessageType.Exception, 0L, false, messageTypeName ?? string.Empty);
+				mParent.FireTransCompleteEvent(sMessage, enumQueueProcessorMessageType.Exception, 0L, false, messageTypeName ?? string.Empty);
 			}
 		}
 
@@ -413,7 +413,7 @@ namespace GalraNo.SureScripts.Plugins.Escalation
 						// A status of "E" reports failure to the parent, and any other status
 						// reports success. messageTypeName was set for this row above, so it is
 						// never null here.
-						mParent.FireTransCompleteEvent("Transaction Complete", GalraNo.NextMD.Messages.enumQueueProcessorMessageType.Transaction, 0L, status.ToUpper() == "E" ? false : true, messageTypeName.ToString());
+						mParent.FireTransCompleteEvent("Transaction Complete", enumQueueProcessorMessageType.Transaction, 0L, status.ToUpper() == "E" ? false : true, messageTypeName.ToString());
 						#endregion esclation queue processing
 					}
 				}

@@ -176,7 +176,7 @@ namespace GalraNo.SureScripts.Plugins.Export
 
             mParent.FireTransCompleteEvent(
                 Msg,
-                GalraNo.NextMD.Messages.enumQueueProcessorMessageType.Error,
+                enumQueueProcessorMessageType.Error,
                 0,
                 false,
                 messageTypeName.ToString());
@@ -506,7 +506,7 @@ namespace GalraNo.SureScripts.Plugins.Export
                     // The success flag is true for any status other than "E".
                     mParent.FireTransCompleteEvent(
                         "Transaction Complete",
-                        GalraNo.NextMD.Messages.enumQueueProcessorMessageType.Processed,
+                        enumQueueProcessorMessageType.Processed,
                         0,
                         sStatus.ToUpper() != "E",
                         messageTypeName.ToString());

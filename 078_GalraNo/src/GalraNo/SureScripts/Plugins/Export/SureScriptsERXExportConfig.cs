@@ -202,13 +202,13 @@ namespace GalraNo.SureScripts.Plugins.Export
             // field. If a key appears in several rows, the last row read wins.
             if (string.Compare(Item, "NG_SS_PASSWORD", true) == 0)
             {
-                msPassword = GalraNo.NextMD.Messages.ProcessorUtility.DecryptBlowFishValue(Value);
+                msPassword = ProcessorUtility.DecryptBlowFishValue(Value);
                 return true;
             }
 
             if (string.Compare(Item, "NG_SS_USERNAME", true) == 0)
             {
-                msUsername = GalraNo.NextMD.Messages.ProcessorUtility.DecryptBlowFishValue(Value);
+                msUsername = ProcessorUtility.DecryptBlowFishValue(Value);
                 return true;
             }
 
@@ -246,7 +246,7 @@ namespace GalraNo.SureScripts.Plugins.Export
             {
                 // Test mode is on only when the decrypted value equals "TRUE" after upper-casing,
                 // so "true" also enables it.
-                mbTestMode = (GalraNo.NextMD.Messages.ProcessorUtility.DecryptBlowFishValue(Value).ToUpper() == "TRUE" ? true : false);
+                mbTestMode = (ProcessorUtility.DecryptBlowFishValue(Value).ToUpper() == "TRUE" ? true : false);
                 return true;
             }
 
@@ -774,7 +774,7 @@ namespace GalraNo.SureScripts.Plugins.Export
         /// </summary>
         protected override void SetDefaultValues()
         {
-            GalraNo.NextMD.AssemblySettings appSettings = new GalraNo.NextMD.AssemblySettings();
+            AssemblySettings appSettings = new AssemblySettings();
 
             base.SetDefaultValues();
 

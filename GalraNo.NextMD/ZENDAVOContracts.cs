@@ -84,7 +84,9 @@ namespace GalraNo.GaldaRel.Contracts
 
         string ContactNumber { get; set; }
 
-        string AddressLine { get; set; }
+        string AddressLine1 { get; set; }
+
+        string AddressLine2 { get; set; }
 
         string City { get; set; }
 
@@ -99,7 +101,7 @@ namespace GalraNo.GaldaRel.Contracts
 
     /// <summary>A site's contact details, kept per machine and database.</summary>
     [Serializable]
-    public class ZENDAVOContactInfo : INCSContactInfo
+    public class ZENDAVOContactInfo : GalraNo.GaldaRel.Core.NGWebNameValuePair, INCSContactInfo
     {
         public ZENDAVOContactInfo()
         {
@@ -120,7 +122,9 @@ namespace GalraNo.GaldaRel.Contracts
 
         public string ContactNumber { get; set; }
 
-        public string AddressLine { get; set; }
+        public string AddressLine1 { get; set; }
+
+        public string AddressLine2 { get; set; }
 
         public string City { get; set; }
 
@@ -141,7 +145,8 @@ namespace GalraNo.GaldaRel.Contracts
             info.AdminName = info.AdminName ?? string.Empty;
             info.EmailAddress = info.EmailAddress ?? string.Empty;
             info.ContactNumber = info.ContactNumber ?? string.Empty;
-            info.AddressLine = info.AddressLine ?? string.Empty;
+            info.AddressLine1 = info.AddressLine1 ?? string.Empty;
+            info.AddressLine2 = info.AddressLine2 ?? string.Empty;
             info.City = info.City ?? string.Empty;
             info.State = info.State ?? string.Empty;
             info.ZipCode = info.ZipCode ?? string.Empty;
@@ -151,8 +156,8 @@ namespace GalraNo.GaldaRel.Contracts
 
         public override string ToString()
         {
-            return string.Format("MachineName={0}; DBName={1}; OrganizationName={2}; AdminName={3}; EmailAddress={4}; ContactNumber={5}; AddressLine={6}; City={7}; State={8}; ZipCode={9}; Country={10}; GCNumber={11}",
-                MachineName, DBName, OrganizationName, AdminName, EmailAddress, ContactNumber, AddressLine, City, State, ZipCode, Country, GCNumber);
+            return string.Format("MachineName={0}; DBName={1}; OrganizationName={2}; AdminName={3}; EmailAddress={4}; ContactNumber={5}; AddressLine1={6}; AddressLine2={7}; City={8}; State={9}; ZipCode={10}; Country={11}; GCNumber={12}",
+                MachineName, DBName, OrganizationName, AdminName, EmailAddress, ContactNumber, AddressLine1, AddressLine2, City, State, ZipCode, Country, GCNumber);
         }
     }
 

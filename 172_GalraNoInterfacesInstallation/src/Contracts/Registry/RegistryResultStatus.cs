@@ -1,0 +1,9 @@
+namespace GalraNo.Interfaces.Installation.Contracts.Registry
+{
+    /// <summary>The outcome of a registry read or write.</summary>
+    public enum RegistryResultStatus
+    {
+        Success,
+        Error
+    }
+}

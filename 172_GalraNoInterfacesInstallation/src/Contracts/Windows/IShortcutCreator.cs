@@ -1,0 +1,7 @@
+namespace GalraNo.Interfaces.Installation.Contracts.Windows
+{
+    public interface IShortcutCreator
+    {
+        void CreateShortcut(string executablePath, string shortcutFilePath);
+    }
+}

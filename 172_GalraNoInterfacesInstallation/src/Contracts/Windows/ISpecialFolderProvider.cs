@@ -1,0 +1,7 @@
+namespace GalraNo.Interfaces.Installation.Contracts.Windows
+{
+    public interface ISpecialFolderProvider
+    {
+        string GetDesktopPathForCurrentUser();
+    }
+}

@@ -1,0 +1,9 @@
+namespace GalraNo.Interfaces.Installation.Contracts.WindowsService
+{
+    /// <summary>The account a Windows service runs as.</summary>
+    public enum WindowsServiceAccountType
+    {
+        LocalSystem,
+        User
+    }
+}

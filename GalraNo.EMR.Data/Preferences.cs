@@ -1,0 +1,65 @@
+using GalraNo.Core;
+using GalraNo.Data;
+
+namespace GalraNo.EMR.Data
+{
+    /// <summary>
+    /// EMR preferences of one user: a preference (a name in a preference group, the preferences and preference_groups
+    /// tables) takes the user's own value in preference_list, else the value set for all users (user_id -1), else "".
+    /// </summary>
+    public class Preferences
+    {
+        private readonly string m_userId;
+
+        public Preferences(string userId)
+        {
+            m_userId = userId;
+        }
+
+        /// <summary>One preference: its group and its name.</summary>
+        public sealed class PrefKey
+        {
+            public PrefKey(string group, string name)
+            {
+                Group = group;
+                Name = name;
+            }
+            public string Group { get; private set; }
+            public string Name { get; private set; }
+        }
+
+        /// <summary>The preferences that the EMR reads, by group.</summary>
+        public static class Pref
+        {
+            public static class PatientEducation
+            {
+                public static readonly PrefKey AllowWithoutLicense = new PrefKey("PatientEducation", "AllowWithoutLicense");
+                public static readonly PrefKey CodesFileLocation = new PrefKey("PatientEducation", "CodesFileLocation");
+                public static readonly PrefKey WebUrl = new PrefKey("PatientEducation", "WebUrl");
+                public static readonly PrefKey ContentPath = new PrefKey("PatientEducation", "ContentPath");
+                public static readonly PrefKey ServerPath = new PrefKey("PatientEducation", "ServerPath");
+            }
+        }
+
+        /// <summary>The value of the preference for this user ("" when none is set).</summary>
+        public string Value(PrefKey key)
+        {
+            int userId;
+            if (!int.TryParse(m_userId, out userId))
+                userId = -1;
+            string sql = "SELECT pl.preference_value FROM preference_list pl "
+                + "INNER JOIN preferences p ON p.preference_id = pl.preference_id "
+                + "INNER JOIN preference_groups g ON g.group_id = p.group_id "
+                + "WHERE g.group_name = @group_name AND p.preference_name = @preference_name AND pl.user_id IN (@user_id, -1) "
+                + "ORDER BY pl.user_id DESC";
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                SmartValue value = client.ExecuteSmartValue(sql,
+                    new SmartParam("@group_name", key.Group),
+                    new SmartParam("@preference_name", key.Name),
+                    new SmartParam("@user_id", userId));
+                return value == null || value.IsNull ? string.Empty : value.ToString();
+            }
+        }
+    }
+}

@@ -1,0 +1,767 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Reflection;
+using GalraNo.GaldaRel.Core;
+using GalraNo.GaldaRel.Practice;
+using GalraNo.NextMD.Core;
+using GalraNo.NextMD.Data;
+using GalraNo.Data;
+
+// Entities, enums and manager contracts of the portal's administration screens (routing rules, online
+// profiles, notification templates, certificates, enrollment requests, EPM masters); written from
+// their callers in the models (055) and screens.
+
+namespace GalraNo.GaldaRel.Core
+{
+    /// <summary>
+    /// A portal object read from a row: the base columns, then each other column into the property of
+    /// that name (underscores and case ignored), so a query names its columns after the properties.
+    /// </summary>
+    [Serializable]
+    public class NGWebRowObject : NGWebObject
+    {
+        public NGWebRowObject()
+        { }
+
+        public NGWebRowObject(IDataReader reader)
+            : base(reader)
+        { }
+
+        static readonly string[] BaseColumns = { "ROW_ID", "DELETE_IND", "CREATED_BY", "MODIFIED_BY", "CREATE_TIMESTAMP", "MODIFY_TIMESTAMP" };
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string column = reader.GetName(index).Trim();
+            if (Array.IndexOf(BaseColumns, column.ToUpper()) >= 0)
+                return base.SetValue(index, ref reader);
+            PropertyInfo prop = GetType().GetProperty(column.Replace("_", string.Empty), BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase);
+            if (prop == null || !prop.CanWrite)
+                return true;
+            object val = ExtractField(reader, index);
+            if (val == null)
+                return true;
+            Type type = Nullable.GetUnderlyingType(prop.PropertyType) ?? prop.PropertyType;
+            if (type.IsEnum)
+                val = val is string ? Enum.Parse(type, (string)val, true) : Enum.ToObject(type, Convert.ToInt32(val));
+            else if (type == typeof(bool) && val is string)
+                val = ((string)val).Trim().ToUpper() == "Y" || ((string)val).Trim() == "1" || ((string)val).Trim().ToLower() == "true";
+            else
+                val = Convert.ChangeType(val, type);
+            prop.SetValue(this, val, null);
+            return true;
+        }
+    }
+
+    /// <summary>An id and a display name that a list shows and the user selects.</summary>
+    [Serializable]
+    public class NGWebNameValuePair : NGWebRowObject
+    {
+        public NGWebNameValuePair()
+        { }
+
+        public NGWebNameValuePair(string id, string name)
+            : this()
+        {
+            Id = id;
+            Name = name;
+        }
+
+        public NGWebNameValuePair(IDataReader reader)
+            : base(reader)
+        { }
+    }
+
+    /// <summary>A user or a security group, as the user pickers list them.</summary>
+    [Serializable]
+    public class NGWebSecurityValuePair : NGWebNameValuePair
+    {
+        public NGWebSecurityValuePair()
+        { }
+
+        public NGWebSecurityValuePair(IDataReader reader)
+            : base(reader)
+        { }
+
+        /// <summary>True for a group, false for a user.</summary>
+        public bool IsGroup { get; set; }
+    }
+
+    /// <summary>The messages of a failed validation, shown to the user.</summary>
+    public class ValidationErrorsCollection : List<string>
+    { }
+}
+
+namespace GalraNo.GaldaRel
+{
+    /// <summary>
+    /// The session of the portal's administration screens: the logged-in user and the practice and
+    /// enterprise worked on. One instance per process (Instance), passed to the models and managers.
+    /// </summary>
+    public class GaldaRelSessionGlobals : GalraNo.GaldaRel.Contracts.ISession
+    {
+        static GaldaRelSessionGlobals s_Instance;
+
+        public GaldaRelSessionGlobals()
+        {
+            CurrentPractice = new GaldaRelPractice();
+            CurrentEnterprise = new GaldaRelEnterprise();
+            CurrentUserId = CurrentPracticeEmrId = CurrentEnterpriseEmrId = string.Empty;
+        }
+
+        public static GaldaRelSessionGlobals Instance
+        {
+            get
+            {
+                if (s_Instance == null)
+                    s_Instance = new GaldaRelSessionGlobals();
+                return s_Instance;
+            }
+            set { s_Instance = value; }
+        }
+
+        public NGWebEntity User { get; set; }
+
+        public string CurrentUserId { get; set; }
+
+        public string Environment { get; set; }
+
+        public string LogTargetName { get; set; }
+
+        public GaldaRelPractice CurrentPractice { get; set; }
+
+        public GaldaRelEnterprise CurrentEnterprise { get; set; }
+
+        public string CurrentPracticeEmrId { get; set; }
+
+        public string CurrentEnterpriseEmrId { get; set; }
+    }
+}
+
+namespace GalraNo.GaldaRel.Contracts
+{
+    public enum GaldaRelRoutingNodeTypes
+    {
+        Root, Top, CancelTop, CancelFallBack, EnrollTop, Case, CaseEPM, CaseEvent, Class, Department, Resource,
+        EPMResource, Event, External, Location, MessageType, UserRoute, GroupRoute, InboxGroupRoute
+    }
+
+    public enum GaldaRelAppointmentRequestType { None, NonRealTime, Realtime }
+
+    public enum MessageCategories { None, Appointment, ApptCancellation, PatientInitiatedEnrollment }
+
+    public enum NGPreferenceTypes { None, AppointmentRequest }
+
+    /// <summary>
+    /// A node of a practice's routing tree (appointment, cancellation and enrollment rules, online
+    /// profiles): what it stands for (NodeType, NodeObjectId) and its parent node.
+    /// </summary>
+    [Serializable]
+    public class GaldaRelRoutingNode : NGWebRowObject
+    {
+        public GaldaRelRoutingNode()
+        {
+            ParentId = NodeObjectId = NxPracticeId = PracticeId = Description = InstructionText = string.Empty;
+            ChildNodes = new List<GaldaRelRoutingNode>();
+        }
+
+        public GaldaRelRoutingNode(IDataReader reader)
+            : base(reader)
+        {
+            ChildNodes = new List<GaldaRelRoutingNode>();
+        }
+
+        public string ParentId { get; set; }
+
+        [System.Xml.Serialization.XmlIgnore]
+        public GaldaRelRoutingNode Parent { get; set; }
+
+        [System.Xml.Serialization.XmlIgnore]
+        public List<GaldaRelRoutingNode> ChildNodes { get; set; }
+
+        public GaldaRelRoutingNodeTypes NodeType { get; set; }
+
+        public string NodeObjectId { get; set; }
+
+        public string NxPracticeId { get; set; }
+
+        public string PracticeId { get; set; }
+
+        public string Description { get; set; }
+
+        public MessageCategories MessageCategory { get; set; }
+
+        public GaldaRelAppointmentRequestType IsRealtime { get; set; }
+
+        public GaldaRelAppointmentRequestType AppointmentRequestType { get; set; }
+
+        public bool AvailableToEnrolledPatients { get; set; }
+
+        public bool AvailableToNewEnrollment { get; set; }
+
+        public string InstructionText { get; set; }
+
+        public bool NoReply { get; set; }
+    }
+
+    /// <summary>A person's preferred routing for a kind of request.</summary>
+    [Serializable]
+    public class GaldaRelRoutingPrefs : NGWebRowObject
+    {
+        public GaldaRelRoutingPrefs() { }
+        public GaldaRelRoutingPrefs(IDataReader reader) : base(reader) { }
+        public string PersonId { get; set; }
+        public string NxPracticeId { get; set; }
+        public int PreferenceType { get; set; }
+        /// <summary>The routing node of the provider (online identity) and of the message sub-category chosen last time.</summary>
+        public string OnlineIdentity { get; set; }
+        public string MsgSubCategory { get; set; }
+    }
+
+    [Serializable]
+    public class ApptInstruction : NGWebRowObject
+    {
+        public ApptInstruction() { }
+        public ApptInstruction(IDataReader reader) : base(reader) { }
+        public string RoutingNodeId { get; set; }
+        public string InstructionText { get; set; }
+    }
+
+    [Serializable]
+    public class ApptCancelReason : NGWebRowObject
+    {
+        public ApptCancelReason() { }
+        public ApptCancelReason(IDataReader reader) : base(reader) { }
+        public string NxPracticeId { get; set; }
+        public string Description { get; set; }
+    }
+
+    [Serializable]
+    public class EPMResources : NGWebNameValuePair
+    {
+        public EPMResources() { Description = string.Empty; }
+        public EPMResources(IDataReader reader) : base(reader) { }
+        public string Description { get; set; }
+        public string ProviderId { get; set; }
+        public string PracticeId { get; set; }
+    }
+
+    [Serializable]
+    public class EPMEvents : NGWebNameValuePair
+    {
+        public EPMEvents() { }
+        public EPMEvents(IDataReader reader) : base(reader) { }
+        public string Description { get; set; }
+        public string PracticeId { get; set; }
+    }
+
+    [Serializable]
+    public class Location : NGWebNameValuePair
+    {
+        public Location() { }
+        public Location(IDataReader reader) : base(reader) { }
+        public string PracticeId { get; set; }
+        public bool IsPatientSchedulable { get; set; }
+        public string Phone { get; set; }
+        public string Address1 { get; set; }
+        public string Address2 { get; set; }
+        public string City { get; set; }
+        public string State { get; set; }
+        public string Zip { get; set; }
+
+        /// <summary>The location's postal address.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public LocationAddress Address
+        {
+            get { return new LocationAddress(this); }
+        }
+    }
+
+    /// <summary>A location's postal address, printed one line a part.</summary>
+    public class LocationAddress
+    {
+        readonly Location m_Location;
+
+        public LocationAddress(Location location)
+        {
+            m_Location = location;
+        }
+
+        /// <summary>The address lines, the city line last, each ended by a line break; empty parts left out.</summary>
+        public string GetPrintable()
+        {
+            System.Text.StringBuilder sb = new System.Text.StringBuilder();
+            foreach (string line in new string[] { m_Location.Address1, m_Location.Address2 })
+                if (!string.IsNullOrEmpty(line))
+                    sb.Append(line).Append("\r\n");
+            string cityLine = ((m_Location.City ?? string.Empty) + ", " + (m_Location.State ?? string.Empty) + " " + (m_Location.Zip ?? string.Empty)).Trim(' ', ',');
+            if (cityLine.Length > 0)
+                sb.Append(cityLine).Append("\r\n");
+            return sb.ToString();
+        }
+    }
+
+    [Serializable]
+    public class Provider : NGWebNameValuePair
+    {
+        public Provider() { }
+        public Provider(IDataReader reader) : base(reader) { }
+        public string PracticeId { get; set; }
+    }
+
+    [Serializable]
+    public class ProviderClass : NGWebNameValuePair
+    {
+        public ProviderClass() { }
+        public ProviderClass(IDataReader reader) : base(reader) { }
+        public string PracticeId { get; set; }
+    }
+
+    public enum CustomNotificationType { CustomNotificationTemplate, CustomNotificationReminderLetter, CustomNotificationLetter, CustomNotificationCopy }
+
+    public enum EmailTemplateType { HTMLEmailTemplate, PlainTextTemplate, TextMessageTemplate }
+
+    public interface IPracticeWebText
+    {
+        string Id { get; set; }
+        string NxPracticeId { get; set; }
+        string ItemValue { get; set; }
+    }
+
+    /// <summary>A text of a practice's notification template (HTML, plain text or text message).</summary>
+    [Serializable]
+    public class PracticeWebText : NGWebRowObject, IPracticeWebText
+    {
+        public PracticeWebText()
+        {
+            NxPracticeId = Description = ItemValue = DefaultValue = string.Empty;
+        }
+        public PracticeWebText(IDataReader reader) : base(reader) { }
+        public string NxPracticeId { get; set; }
+        public string Description { get; set; }
+        public string ItemValue { get; set; }
+        public string DefaultValue { get; set; }
+        public int ItemId { get; set; }
+        public EmailTemplateType EmailTemplateType { get; set; }
+    }
+
+    public interface ICustomNotificationTemplate
+    {
+        string Id { get; set; }
+        string Name { get; set; }
+        string Comments { get; set; }
+        bool IsDirty { get; set; }
+        bool IsDeleted { get; set; }
+        string NxPracticeId { get; set; }
+        CustomNotificationType NotificationTemplateType { get; set; }
+        PracticeWebText NotificationTextHtml { get; set; }
+        PracticeWebText NotificationPlainText { get; set; }
+        PracticeWebText NotificationTextMessage { get; set; }
+    }
+
+    /// <summary>A practice's notification template: its three texts (HTML, plain text, text message).</summary>
+    [Serializable]
+    public class CustomNotificationTemplate : NGWebRowObject, ICustomNotificationTemplate
+    {
+        public CustomNotificationTemplate()
+        {
+            Comments = NxPracticeId = HTMLEmailTemplateId = PlainTextTemplateId = TextMessageTemplateId = string.Empty;
+            TextHTMLEmailTemplate = TextPlainTextTemplate = TextTextMessageTemplate = string.Empty;
+        }
+        public CustomNotificationTemplate(IDataReader reader) : base(reader) { }
+        public string Comments { get; set; }
+        public string NxPracticeId { get; set; }
+        public CustomNotificationType NotificationTemplateType { get; set; }
+        public string HTMLEmailTemplateId { get; set; }
+        public string PlainTextTemplateId { get; set; }
+        public string TextMessageTemplateId { get; set; }
+        public string TextHTMLEmailTemplate { get; set; }
+        public string TextPlainTextTemplate { get; set; }
+        public string TextTextMessageTemplate { get; set; }
+        [System.Xml.Serialization.XmlIgnore]
+        public PracticeWebText NotificationTextHtml { get; set; }
+        [System.Xml.Serialization.XmlIgnore]
+        public PracticeWebText NotificationPlainText { get; set; }
+        [System.Xml.Serialization.XmlIgnore]
+        public PracticeWebText NotificationTextMessage { get; set; }
+    }
+
+    [Serializable]
+    public class ApptNotificationResourceItem : NGWebRowObject
+    {
+        public ApptNotificationResourceItem() { }
+        public ApptNotificationResourceItem(IDataReader reader) : base(reader) { }
+        public string NxPracticeId { get; set; }
+        public string ResourceId { get; set; }
+    }
+
+    [Serializable]
+    public class ApptNotificationConfigItem : NGWebRowObject
+    {
+        public ApptNotificationConfigItem() { }
+        public ApptNotificationConfigItem(IDataReader reader) : base(reader) { }
+        public string NxPracticeId { get; set; }
+        public string EventId { get; set; }
+        public string TemplateId { get; set; }
+    }
+
+    public enum CertificatePurpose { None }
+
+    /// <summary>A certificate a practice connects with; the user name and passwords are kept encrypted.</summary>
+    [Serializable]
+    public class CertificateEntity : NGWebRowObject
+    {
+        public CertificateEntity() { }
+        public CertificateEntity(IDataReader reader) : base(reader) { }
+        public string NxPracticeId { get; set; }
+        public string CertFileName { get; set; }
+        public string CertRawData { get; set; }
+        public string CertPemFileName { get; set; }
+        public string CertPemRawData { get; set; }
+        public string CertInstallPwd { get; set; }
+        public DateTime? CertStartDate { get; set; }
+        public DateTime? CertExpDate { get; set; }
+        public string UserName { get; set; }
+        public string Password { get; set; }
+        public CertificatePurpose CertPurpose { get; set; }
+    }
+
+    public interface IAutoEnrollConfig
+    {
+        string NxPracticeId { get; set; }
+    }
+
+    /// <summary>A practice's bulk auto-enrollment settings.</summary>
+    [Serializable]
+    public class AutoEnrollConfig : NGWebRowObject, IAutoEnrollConfig
+    {
+        public AutoEnrollConfig() { }
+        public AutoEnrollConfig(IDataReader reader) : base(reader) { }
+        public string NxPracticeId { get; set; }
+        public string AppName { get; set; }
+        public string InstanceName { get; set; }
+        public bool EnableBulkEnroll { get; set; }
+        public bool ForceChangeCredentials { get; set; }
+        public bool SendEmailNotifications { get; set; }
+        public int SecurityQuestionId { get; set; }
+        public string SelectedTemplateIds { get; set; }
+    }
+
+    public interface ITemplateSet
+    {
+        string Id { get; set; }
+        string Name { get; set; }
+    }
+
+    [Serializable]
+    public class TemplateSet : NGWebRowObject, ITemplateSet
+    {
+        public TemplateSet() { }
+        public TemplateSet(IDataReader reader) : base(reader) { }
+        public string NxPracticeId { get; set; }
+    }
+
+    [Serializable]
+    public class PracticeDashBoard : NGWebRowObject
+    {
+        public PracticeDashBoard() { }
+        public PracticeDashBoard(IDataReader reader) : base(reader) { }
+        public string NxPracticeId { get; set; }
+        public int NewEnrollmentRequests { get; set; }
+        public int NewAppointmentRequests { get; set; }
+        public int NewMessages { get; set; }
+    }
+
+    public interface IAccountPatientSetting
+    {
+        string Id { get; set; }
+    }
+
+    [Serializable]
+    public class SurveyAnswer : NGWebRowObject
+    {
+        public SurveyAnswer() { }
+        public SurveyAnswer(IDataReader reader) : base(reader) { }
+    }
+
+    [Serializable]
+    public class PHRRequest : NGWebRowObject
+    {
+        public PHRRequest() { }
+        public PHRRequest(string nxPracticeId, string personId, string proxyId)
+        {
+            NxPracticeId = nxPracticeId;
+            PersonId = personId;
+            ProxyId = proxyId;
+        }
+        public PHRRequest(IDataReader reader) : base(reader) { }
+        public string NxPracticeId { get; set; }
+        public string PersonId { get; set; }
+        public string ProxyId { get; set; }
+    }
+
+    public interface IRoutingRuleManager
+    {
+        GaldaRelRoutingNode[] FetchRoutingRules(string nxPracticeId);
+        GaldaRelRoutingNode[] FetchCancelRoutingRules(string nxPracticeId);
+        GaldaRelRoutingNode[] FetchEnrollRoutingRules(string nxPracticeId);
+        ApptInstruction[] FetchAppointmentInstruction(string routingNodeId);
+        GaldaRelRoutingPrefs[] FetchRoutingPrefs(string personId, string nxPracticeId, int preferenceType);
+        bool Save(List<GaldaRelRoutingNode> rules, NGWebEntity user);
+        ValidationErrorsCollection GetValidationErrors();
+    }
+
+    public interface IOnlineProfileManager
+    {
+        GaldaRelRoutingNode[] FetchOnlineProfile(string nxPracticeId);
+        bool Save(List<GaldaRelRoutingNode> profiles, NGWebEntity user);
+        ValidationErrorsCollection GetValidationErrors();
+    }
+
+    public interface ILocationManager
+    {
+        Location[] FetchPracticeLocations(string practiceId);
+    }
+
+    public interface IEPMMastersManager
+    {
+        EPMEvents[] FetchEPMEvents(string practiceId);
+        EPMResources[] FetchEMPResourcesByPractice(string practiceId);
+        EPMResources[] FetchEPMResourcesByProvider(string providerId, string practiceId);
+    }
+
+    public interface ICustomNotificationTemplateManager
+    {
+        ICustomNotificationTemplate[] FetchByPracticeId(string nxPracticeId);
+        ICustomNotificationTemplate[] FetchNotificationByPracticeId(string nxPracticeId);
+        bool Save(List<ICustomNotificationTemplate> templates, NGWebEntity user);
+    }
+
+    public interface IPracticeWebTextManager
+    {
+        bool Save(List<IPracticeWebText> texts, NGWebEntity user);
+    }
+
+    public interface IApptNotificationConfigManager
+    {
+        ApptNotificationConfigItem[] FetchbyPracticeID(string practiceId);
+        bool Save(List<ApptNotificationConfigItem> items, NGWebEntity user);
+    }
+
+    public interface IApptNotificationResourceManager
+    {
+        ApptNotificationResourceItem[] FetchByPracticeID(string practiceId);
+        bool Save(List<ApptNotificationResourceItem> items, NGWebEntity user);
+    }
+
+    public interface ICertificateManager
+    {
+        CertificateEntity[] FetchCertificate(string nxPracticeId);
+        bool SaveCertificate(List<CertificateEntity> certificates);
+        ValidationErrorsCollection GetValidationErrors();
+    }
+
+    /// <summary>An account's paperless-statement setting at one practice.</summary>
+    [Serializable]
+    public class AccountPatientSetting : NGWebRowObject, IAccountPatientSetting
+    {
+        public AccountPatientSetting() { }
+        public AccountPatientSetting(IDataReader reader) : base(reader) { }
+        public string AccountId { get; set; }
+        public string NxPracticeId { get; set; }
+        public string PracticeName { get; set; }
+        public bool PaperlessEnabled { get; set; }
+        public bool IsNew { get; set; }
+    }
+}
+
+namespace GalraNo.NextMD.Contracts
+{
+    public enum EnrollmentRequestStatuses { New, Pending, ToBeProcessed, AcceptedAndProcessed, PostponedRequest, RejectedByUser, RejectedBySystem }
+
+    /// <summary>An item of an inbox, read or not.</summary>
+    public interface IInboxItem
+    {
+        bool IsReviewed { get; set; }
+    }
+
+    public interface IEnrollmentRequest : IInboxItem
+    {
+        string RequestId { get; set; }
+    }
+
+    [Serializable]
+    public class EnrollmentRequest : GalraNo.GaldaRel.Core.NGWebRowObject, IEnrollmentRequest
+    {
+        public EnrollmentRequest() { }
+        public EnrollmentRequest(IDataReader reader) : base(reader) { }
+        public string RequestId { get { return Id; } set { Id = value; } }
+        public bool IsReviewed { get; set; }
+        public string NxPracticeId { get; set; }
+        public string NxEnterpriseId { get; set; }
+        public string AssignedUserId { get; set; }
+        public EnrollmentRequestStatuses CurrentStatus { get; set; }
+    }
+
+    public interface IEnrollmentRequestManager
+    {
+        IEnrollmentRequest[] FetchRequests(string nxEnterpriseId, string nxPracticeId);
+        IEnrollmentRequest[] FetchRequests(string nxEnterpriseId, string nxPracticeId, EnrollmentRequestStatuses[] statuses, bool includeDeleted);
+        IEnrollmentRequest[] FetchDeletedRequests(string nxEnterpriseId, string nxPracticeId);
+        IEnrollmentRequest[] FetchDeletedRequests(string nxEnterpriseId, string nxPracticeId, EnrollmentRequestStatuses[] statuses);
+        IEnrollmentRequest[] FetchUserRequests(string nxEnterpriseId, string nxPracticeId, string userId, string[] secGroups, string[] usrGroups,
+            string[] apptRoutRules, EnrollmentRequestStatuses[] statuses, bool isPassedOnTarget, bool isProcessedByTarget);
+        IEnrollmentRequest FetchRequestItem(string requestId);
+        bool MarkItemAsRead(EnrollmentRequest item);
+        bool DeleteRequests(IEnumerable<IEnrollmentRequest> items);
+        bool SaveEnrollmentRequest(EnrollmentRequest request);
+    }
+}
+
+namespace GalraNo.GaldaRel.Documents
+{
+    public interface IICSImage
+    {
+        string Id { get; }
+        string Name { get; }
+        string EncounterId { get; }
+        bool IsSelected { get; set; }
+    }
+
+    /// <summary>An item of a patient's chart that belongs to an encounter.</summary>
+    public interface IEmrPatientDocument
+    {
+        string EncounterId { get; }
+    }
+
+    /// <summary>A chart item of a patient at a practice, read from one of the chart tables.</summary>
+    [Serializable]
+    public class EmrChartItem : NGWebRowObject, IEmrPatientDocument
+    {
+        public EmrChartItem() { }
+        public EmrChartItem(IDataReader reader) : base(reader) { }
+        public string PersonId { get; set; }
+        public string PracticeId { get; set; }
+        public string EncounterId { get; set; }
+    }
+
+    [Serializable]
+    public class ICSImage : EmrChartItem, IICSImage
+    {
+        public ICSImage() { }
+        public ICSImage(IDataReader reader) : base(reader) { }
+    }
+
+    [Serializable]
+    public class EMRCrystalReport : EmrChartItem
+    {
+        public EMRCrystalReport() { }
+        public EMRCrystalReport(IDataReader reader) : base(reader) { }
+    }
+
+    [Serializable]
+    public class EMRPatientDocument : EmrChartItem
+    {
+        public EMRPatientDocument() { }
+        public EMRPatientDocument(IDataReader reader) : base(reader) { }
+    }
+
+    [Serializable]
+    public class EMRImage : EmrChartItem
+    {
+        public EMRImage() { }
+        public EMRImage(IDataReader reader) : base(reader) { }
+    }
+
+    [Serializable]
+    public class PatientEMail : EmrChartItem
+    {
+        public PatientEMail() { }
+        public PatientEMail(IDataReader reader) : base(reader) { }
+    }
+
+    [Serializable]
+    public class PatientEducation : EmrChartItem
+    {
+        public PatientEducation() { }
+        public PatientEducation(IDataReader reader) : base(reader) { }
+    }
+
+    /// <summary>A visit of a patient.</summary>
+    [Serializable]
+    public class PatientEncounter : NGWebRowObject
+    {
+        public PatientEncounter() { }
+        public PatientEncounter(IDataReader reader) : base(reader) { }
+        public string PersonId { get; set; }
+        public string PracticeId { get; set; }
+        public DateTime EncounterDateTime { get; set; }
+    }
+
+    /// <summary>The rows of one of the chart tables for a patient at a practice.</summary>
+    [Serializable]
+    public class EmrChartItemCollection<T> : NGWebArrayList<T> where T : NGWebObject
+    {
+        public EmrChartItemCollection() { }
+
+        protected EmrChartItemCollection(ClientDatabaseConnection cdb, string table, string patientId, string practiceId)
+            : base(cdb, "SELECT * FROM " + table + " WHERE person_id = @person_id AND practice_id = @practice_id AND delete_ind = 'N'",
+                new SmartParam("@person_id", patientId), new SmartParam("@practice_id", practiceId))
+        { }
+    }
+
+    public class EMRCrystalReportCollection : EmrChartItemCollection<EMRCrystalReport>
+    {
+        public EMRCrystalReportCollection(ClientDatabaseConnection cdb, string patientId, string practiceId)
+            : base(cdb, "nx_emr_crystal_report", patientId, practiceId) { }
+    }
+
+    public class EMRPatientDocumentCollection : EmrChartItemCollection<EMRPatientDocument>
+    {
+        public EMRPatientDocumentCollection(ClientDatabaseConnection cdb, string practiceId, string patientId)
+            : base(cdb, "nx_emr_patient_document", patientId, practiceId) { }
+    }
+
+    public class EMRImageCollection : EmrChartItemCollection<EMRImage>
+    {
+        public EMRImageCollection(ClientDatabaseConnection cdb, string patientId, string practiceId)
+            : base(cdb, "nx_emr_image", patientId, practiceId) { }
+    }
+
+    public class PatientEMailCollection : EmrChartItemCollection<PatientEMail>
+    {
+        public PatientEMailCollection(ClientDatabaseConnection cdb, string patientId, string practiceId)
+            : base(cdb, "nx_patient_email", patientId, practiceId) { }
+    }
+
+    public class PatientEducationCollection : EmrChartItemCollection<PatientEducation>
+    {
+        public PatientEducationCollection(ClientDatabaseConnection cdb, string patientId, string practiceId)
+            : base(cdb, "nx_patient_education_item", patientId, practiceId) { }
+    }
+
+    public class PatientEncounterCollection : EmrChartItemCollection<PatientEncounter>
+    {
+        public PatientEncounterCollection(ClientDatabaseConnection cdb, string patientId, string practiceId)
+            : base(cdb, "nx_patient_encounter", patientId, practiceId) { }
+
+        public void SortByEncounterDate(System.ComponentModel.ListSortDirection direction)
+        {
+            Sort((a, b) => direction == System.ComponentModel.ListSortDirection.Ascending
+                ? a.EncounterDateTime.CompareTo(b.EncounterDateTime) : b.EncounterDateTime.CompareTo(a.EncounterDateTime));
+        }
+    }
+
+    /// <summary>The reads of a document, oldest first.</summary>
+    public class GaldaRelDocumentActionCollection : NGWebArrayList<GaldaRelDocumentAction>
+    {
+        /// <summary>One line per read: when and by whom.</summary>
+        public string WriteDocumentHistory()
+        {
+            System.Text.StringBuilder sb = new System.Text.StringBuilder();
+            foreach (GaldaRelDocumentAction a in this)
+                sb.Append(a.ReadWhen.ToString("MM/dd/yyyy hh:mm tt")).Append(" ").Append(a.ReadbyName ?? a.ReadbyId).Append("<br />");
+            return sb.ToString();
+        }
+    }
+}

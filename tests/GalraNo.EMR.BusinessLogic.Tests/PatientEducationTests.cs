@@ -1,0 +1,54 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using GalraNo.EMR.Data;
+using GalraNo.EMR.PatientEducation;
+using Xunit;
+
+namespace GalraNo.EMR.BusinessLogic.Tests
+{
+    /// <summary>Part 108's business layer (behind its licence check): handout search, handouts saved in an encounter.</summary>
+    public class PatientEducationTests
+    {
+        public PatientEducationTests()
+        {
+            Database.Ready();
+        }
+
+        [Fact]
+        public void SearchByTitleFindsTheHandout()
+        {
+            PatientEducationDocument[] found = PatientEducationBroswerBO.Instance.SearchForDocuments("Bronchitis in Adults",
+                PatientEducationBroswerBO.SearchType.Title, PatientEducationDocument.DocumentLanguage.English,
+                new List<PatientEducationDocument.AgeGroup>(), PatientEducationDocument.PatientGender.Both);
+
+            Assert.NotNull(found);
+            PatientEducationDocument doc = Array.Find(found, d => d.ID == Database.HandoutId);
+            Assert.NotNull(doc);
+            Assert.Equal(Database.HandoutFile, doc.Filename);
+            string path = PatientEducationBroswerBO.Instance.GetDocumentFullPath(doc.Filename, PatientEducationDocument.DocumentLanguage.English);
+            Assert.True(File.Exists(new Uri(path).IsFile ? new Uri(path).LocalPath : path), path);
+        }
+
+        [Fact]
+        public void SavedHandoutOpensFromTheEncounterAndCountsAsThere()
+        {
+            string encounter = Guid.NewGuid().ToString();
+            string source = Path.Combine(Path.Combine(Database.ServerPath, "content"), Database.HandoutFile);
+            new PatientEducationDataDbHelper().AddDocument(encounter, "Asthma sheet", Database.HandoutId.ToString(), source, 0);
+
+            string opened = PatientEducationBroswerBO.Instance.GetPatientDocumentPath(encounter, "Asthma sheet");
+
+            Assert.Equal(File.ReadAllText(source), File.ReadAllText(opened));
+            Assert.True(PatientEducationDbHelper.Instance.DoesPatientDocExistsInEncounter(encounter, Database.HandoutId.ToString()));
+            Assert.False(PatientEducationDbHelper.Instance.DoesPatientDocExistsInEncounter(Guid.NewGuid().ToString(), Database.HandoutId.ToString()));
+        }
+
+        [Fact]
+        public void UnknownEncounterOrDescriptionGivesNoPath()
+        {
+            Assert.Equal("", PatientEducationBroswerBO.Instance.GetPatientDocumentPath("not-a-guid", "Asthma sheet"));
+            Assert.Equal("", PatientEducationBroswerBO.Instance.GetPatientDocumentPath(Guid.NewGuid().ToString(), "No such sheet"));
+        }
+    }
+}
