@@ -70,6 +70,29 @@ namespace GalraNo.Core
             return ToString();
         }
 
+        /// <summary>The SSN as stored: its digits alone (123-45-6789 gives 123456789).</summary>
+        public string GetNGSSN()
+        {
+            return DigitsOf(GetString());
+        }
+
+        /// <summary>The zip code as stored: its digits alone (12345-6789 gives 123456789).</summary>
+        public string GetNGZip()
+        {
+            return DigitsOf(GetString());
+        }
+
+        private static string DigitsOf(string text)
+        {
+            System.Text.StringBuilder digits = new System.Text.StringBuilder();
+            foreach (char c in text ?? "")
+            {
+                if (char.IsDigit(c))
+                    digits.Append(c);
+            }
+            return digits.ToString();
+        }
+
         /// <summary>The text, or null when there is no value.</summary>
         public string GetNullableString()
         {

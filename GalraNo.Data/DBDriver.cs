@@ -15,9 +15,10 @@ namespace GalraNo.Data
             m_Client = client;
         }
 
+        /// <summary>A new client on the same database, for the caller to use and dispose.</summary>
         public DatabaseClient DatabaseClient
         {
-            get { return m_Client; }
+            get { return m_Client.OpenAnother(); }
         }
 
         public DatabaseDriver DBDriverType

@@ -221,6 +221,12 @@ namespace GalraNo.Data
             get { return m_Settings.Driver; }
         }
 
+        /// <summary>Another connection with this client's settings.</summary>
+        internal DatabaseClient OpenAnother()
+        {
+            return new DatabaseClient(m_Instance, m_Settings);
+        }
+
         public DBDriver DBDriver
         {
             get { return m_Driver ?? (m_Driver = new DBDriver(this)); }

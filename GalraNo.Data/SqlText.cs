@@ -80,7 +80,7 @@ namespace GalraNo.Data
                     i = j;
                     continue;
                 }
-                if (c == '@' && i + 1 < text.Length && (char.IsLetter(text[i + 1]) || text[i + 1] == '_')
+                if (c == '@' && i + 1 < text.Length && (char.IsLetterOrDigit(text[i + 1]) || text[i + 1] == '_')
                     && (i == 0 || text[i - 1] != '@'))
                 {
                     int j = i + 1;

@@ -34,6 +34,32 @@ namespace GalraNo.Interfaces.Common
             Metrics = new AgentMetrics();
         }
 
+        /// <summary>
+        /// An agent run by a tool rather than by the service (the holding-tank migration): its settings come from
+        /// the configuration it is given.
+        /// </summary>
+        public AgentInfo(string name, string agentType, GalraNo.Core.Configuration.IConfiguration configuration, string dsn, string userId, string password,
+                         object logWriter, AgentBehaviorInfo.DirectionEnum direction, AgentBehaviorInfo.DTLFormatEnum dtlFormat,
+                         AgentBehaviorInfo.ProcessingTypeEnum processingType)
+            : this(name, agentType, null, dsn, userId, password, logWriter)
+        {
+            Configuration = configuration;
+            Direction = direction;
+            DTLFormat = dtlFormat;
+            ProcessingType = processingType;
+        }
+
+        public GalraNo.Core.Configuration.IConfiguration Configuration { get; private set; }
+        public AgentBehaviorInfo.DirectionEnum Direction { get; private set; }
+        public AgentBehaviorInfo.DTLFormatEnum DTLFormat { get; private set; }
+        public AgentBehaviorInfo.ProcessingTypeEnum ProcessingType { get; private set; }
+
+        /// <summary>A new client on the agent's database, for the caller to dispose.</summary>
+        public GalraNo.Data.DatabaseClient CreateDBClient()
+        {
+            return new GalraNo.Data.DatabaseClient(GalraNo.Core.InstanceMgr.ProcessInstance, DSN, UserID, Password);
+        }
+
         public string Name { get; private set; }
         public string AgentType { get; private set; }
         public AgentOptions Options { get; private set; }

@@ -99,7 +99,10 @@ namespace GalraNo.GaldaRel.Contracts
         Seconds = 0,
         Minutes,
         Hours,
-        Days
+        Days,
+        // The same units under the names some queue processors give them.
+        Second = Seconds,
+        Minute = Minutes
     }
 
     /// <summary>Where a queue processor may run.</summary>

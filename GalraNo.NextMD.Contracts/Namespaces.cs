@@ -5,3 +5,4 @@
 namespace GalraNo.GaldaRel.Contracts { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Contracts.Serialization { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Contracts { internal static class NamespaceMarker { } }
+namespace GalraNo.GaldaRel.Enums { internal static class NamespaceMarker { } }

@@ -115,7 +115,7 @@ namespace GalraNo.GaldaRel.Engines
     /// messages are added, read by type in arrival order while their failed attempts stay under the
     /// limit, counted up on failure and removed once processed.
     /// </summary>
-    public class MessageQueueEngine : IMessageQueueEngine
+    public partial class MessageQueueEngine : IMessageQueueEngine
     {
         private readonly ISession m_Session;
         private readonly IConfigurationProvider m_ConfigProvider;

@@ -269,7 +269,13 @@ namespace GalraNo.GaldaRel
             }
         }
 
-        protected void LoadFromDatabase(ClientDatabaseConnection cdb, DBCommand cmd)
+        /// <summary>The rows of a prepared command, one object each.</summary>
+        public NGWebArrayList(ClientDatabaseConnection cdb, DBCommand cmd)
+        {
+            LoadFromDatabase(cdb, cmd);
+        }
+
+        protected void LoadFromDatabase(DatabaseClient cdb, DBCommand cmd)
         {
             System.Reflection.ConstructorInfo ci = typeof(T).GetConstructor(new Type[] { typeof(IDataReader) });
             using (IDataReader reader = cmd.ExecuteReader())

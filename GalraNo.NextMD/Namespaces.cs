@@ -33,3 +33,4 @@ namespace GalraNo.NextMD.Documents { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.PHR { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.IOLib { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.SDK { internal static class NamespaceMarker { } }
+namespace GalraNo.NextMD.Appointments { internal static class NamespaceMarker { } }

@@ -138,7 +138,7 @@ namespace GalraNo.GaldaRel.Practice
     /// person and keeps one enrollment row per person and site (table portal_enrollments). Patient is null
     /// where no person is found.
     /// </summary>
-    public class PatientPortalAPIEnrollment
+    public partial class PatientPortalAPIEnrollment
     {
         private readonly string m_ExternalId;
         private readonly string m_SiteId;

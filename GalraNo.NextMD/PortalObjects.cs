@@ -136,6 +136,32 @@ namespace GalraNo.GaldaRel.Appointments
             : base(reader)
         { }
 
+        /// <summary>Copies another request.</summary>
+        public GaldaRelAppointmentRequest(GaldaRelAppointmentRequest src)
+            : base(src)
+        {
+            PatientId = src.PatientId;
+            NxPracticeId = src.NxPracticeId;
+            RequestText = src.RequestText;
+            Priority = src.Priority;
+            Status = src.Status;
+            ReceivedWhen = src.ReceivedWhen;
+            m_ReqReason = src.m_ReqReason;
+            m_ReqOnlineIdName = src.m_ReqOnlineIdName;
+            m_PatientFirstName = src.m_PatientFirstName;
+        }
+
+        /// <summary>The reason asked for, the name of the online identity (routing group) it went to and the patient's display name.</summary>
+        protected string m_ReqReason = string.Empty;
+        protected string m_ReqOnlineIdName = string.Empty;
+        protected string m_PatientFirstName = string.Empty;
+
+        public AppointmentPriorities Priority { get; set; }
+
+        public AppointmentStatuses Status { get; set; }
+
+        public DateTime? ReceivedWhen { get; set; }
+
         public GaldaRelAppointmentRequest(ClientDatabaseConnection cdb, string appointmentId)
             : this(cdb, new NGWebArrayList<GaldaRelAppointmentRequest>(cdb, SQL_SELECT, new SmartParam("@row_id", appointmentId)), appointmentId)
         { }
@@ -172,6 +198,16 @@ namespace GalraNo.GaldaRel.Appointments
                 case "REQUEST_TEXT": RequestText = val; return true;
                 default: return base.SetValue(index, ref reader);
             }
+        }
+
+        /// <summary>The practice, patient and text of the request beside the base columns.</summary>
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId));
+            parms.Add(new SmartParam("@patient_id", PatientId));
+            parms.Add(new SmartParam("@request_text", RequestText));
+            return parms.ToArray();
         }
 
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)

@@ -329,5 +329,9 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelSystem(GaldaRelSystem src)
             : base(src)
         { }
+
+        public GaldaRelSystem(System.Data.IDataReader reader)
+            : base(reader)
+        { }
     }
 }

@@ -41,7 +41,6 @@ namespace GalraNo.GaldaRel.Statements { internal static class NamespaceMarker { 
 namespace GalraNo.GaldaRel.Structures { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.UI.Commands { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.UI.Common { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.UI.Communications { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.UI.Compatibility.VB6 { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.UI.Contracts { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.UI.Controls { internal static class NamespaceMarker { } }

@@ -60,9 +60,9 @@ HandleErr:
     End Function
 
     ''' <summary>
-    ''' INACTIVE_INFORMATION: the coverage status from the benefit rows (INACTIVE, MIXED or
-    ''' Verification Needed) and each inactive EB code with its service type. Nothing is written
-    ''' when the coverage is active only.
+    ''' INACTIVE_INFORMATION: the coverage status from the benefit rows (INACTIVE or MIXED) and
+    ''' each inactive EB code with its service type. Nothing is written when the coverage is active
+    ''' only.
     ''' </summary>
     Private Function GetInactiveInformationXML(ByRef lError As Integer, ByRef xml As XMLFile) As Boolean
         Dim asTemp(,) As String = Nothing
@@ -73,7 +73,6 @@ HandleErr:
 
         GetInactiveInformationXML = False
         sStatus = GetInactiveStatus(asTemp, lRows)
-        If Len(sStatus) = 0 Then sStatus = GetVerificationStatus(asTemp, lRows)
 
         If Len(sStatus) > 0 Or miInactiveIndex > 0 Then
             xml.CreateRoot("INACTIVE_INFORMATION")

@@ -119,7 +119,8 @@ ErrHandler:
 		For x = 1 To CShort(Math.Min(UBound(varx), 4))
 			asTrn(x) = varx(x)
 		Next x
-		If Len(asTrn(2)) > 0 Then msTransactionTraceNumber = asTrn(2)
+		' TRN01 1 is the trace of this transaction; 2 refers to an earlier one.
+		If asTrn(1) = "1" Then msTransactionTraceNumber = asTrn(2)
 		If Len(asTrn(3)) > 0 Then msOriginatingCompany = asTrn(3)
 		miTraceCount = miTraceCount + 1
 

@@ -15,6 +15,12 @@ Public Class TALBETRAHelp
         ngTitleDisabled = 1
     End Enum
 
+    ' Another version's modes (100 EligibilityReferral): the help text viewed, or edited.
+    Public Enum eMode
+        eView = 0
+        eEdit = 1
+    End Enum
+
     Public Sub New()
         InitializeComponent()
         SetStyle(ControlStyles.Selectable, False)

@@ -8,3 +8,4 @@ namespace GalraNo.Hie.Configuration
 }
 
 namespace GalraNo.Hie.Configuration.XmlWrappers { internal static class NamespaceMarker { } }
+namespace GalraNo.Hie.Configuration.AppUpdates { internal static class NamespaceMarker { } }

@@ -70,7 +70,10 @@ namespace GalraNo.Hie.Configuration
       SuccessWithWarnings,
       Failure,
       None,
-      NotNecessaryAtVersion
+      NotNecessaryAtVersion,
+      SuccessNoConfigCreated,
+      SuccessWithManualConfigAddition,
+      ErrorIgnoredWithWarningSuccess
     }
 
     public double UpgradedToVersion { get; set; }

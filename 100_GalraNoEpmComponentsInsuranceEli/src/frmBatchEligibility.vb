@@ -494,12 +494,12 @@ Partial Friend Class frmBatchEligibility
     End Sub
     Private Sub MMSetupForm()
         Call SetTabOrder()
-        mcMisc.SetupCommandButton(cmdOK)
-        mcMisc.SetupCommandButton(cmdCancel)
-        mcMisc.SetupImage(imgImage, "ELIGIBILITY")
+        Images.MITAREXImages.SetupCommandButton(cmdOK)
+        Images.MITAREXImages.SetupCommandButton(cmdCancel)
+        Images.MITAREXImages.SetupImage(imgImage, "ELIGIBILITY")
 
         With ctlHelpBatchEligibility
-            .Mode = NGEPMCommon.HelpMode.ngSimple
+            .Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.eMode.eView
             ' The batch/real-time choice is only offered when this form does the submitting. For a
             ' batch request the checkbox is hidden, and the help text changes to match.
             If Not mbRequestBatch Then

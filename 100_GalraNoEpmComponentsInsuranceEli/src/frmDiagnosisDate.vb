@@ -65,7 +65,7 @@ Friend Class frmDiagnosisDate
         mcMisc.SetFormDefaults(Me, True)
 
         SetTabOrder()
-        mcPlaybook.MMStatusMsg()
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady)
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
 

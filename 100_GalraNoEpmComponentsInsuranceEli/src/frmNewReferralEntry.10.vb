@@ -329,13 +329,13 @@ ErrorHandler:
                 ' The arrays are 1-based while list rows are 0-based: diagnosis 1 goes to row 0
                 ' and diagnosis 3 to row 2.
                 For i = 1 To 3
-                    .set_CellText(i - 1, 0, msRSDiagnosisCd(i))
-                    .set_CellText(i - 1, 1, msRSDiagnosisDesc(i))
+                    .CellText(i - 1, 0) = msRSDiagnosisCd(i)
+                    .CellText(i - 1, 1) = msRSDiagnosisDesc(i)
                     ' A stored date of 1900-01-01 00:00:00.000 is treated as no date, so that cell
                     ' stays blank. And does not short-circuit, so both conditions are always
                     ' evaluated.
                     If msRSDiagnosisDate(i) <> Nothing And msRSDiagnosisDate(i) <> "1900-01-01 00:00:00.000" Then
-                        .set_CellText(i - 1, 2, mcODBC.DBFormat(msRSDiagnosisDate(i), TransTypeFormat.DBDateShort, True))
+                        .CellText(i - 1, 2) = mcODBC.DBFormat(msRSDiagnosisDate(i), TransTypeFormat.DBDateShort, True)
                     End If
                 Next i
             End With
@@ -344,8 +344,8 @@ ErrorHandler:
             With lstCPT4
                 .Clear()
                 For i = 1 To 10
-                    .set_CellText(i - 1, 0, msRSProcedureCd(i))
-                    .set_CellText(i - 1, 1, msRSProcedureDesc(i))
+                    .CellText(i - 1, 0) = msRSProcedureCd(i)
+                    .CellText(i - 1, 1) = msRSProcedureDesc(i)
                 Next i
             End With
 
@@ -511,24 +511,24 @@ ErrorHandler:
             ' NM1 element indices follow the X12 layout: 3 is the last name, 4 the first, 5 the
             ' middle and 9 the identification code. Loop 2100B fills the rec_ columns and loop
             ' 2100C fills the subscriber columns.
-            .Vars(8) = oBatchInfo.get_Seg2100B_NM1(9)
+            .Vars(8) = oBatchInfo.Seg2100B_NM1(9)
             ' The same 2100C NM1 element 9 fills both insured_member_id here and person_nbr in
             ' Vars(15).
-            .Vars(9) = oBatchInfo.get_Seg2100C_NM1(9)
+            .Vars(9) = oBatchInfo.Seg2100C_NM1(9)
             .Vars(10) = msNewReferralMode
             .Vars(11) = "S"
-            .Vars(12) = oBatchInfo.get_Seg2100C_NM1(3)
-            .Vars(13) = oBatchInfo.get_Seg2100C_NM1(4)
-            .Vars(14) = oBatchInfo.get_Seg2100C_NM1(5)
-            .Vars(15) = oBatchInfo.get_Seg2100C_NM1(9)
+            .Vars(12) = oBatchInfo.Seg2100C_NM1(3)
+            .Vars(13) = oBatchInfo.Seg2100C_NM1(4)
+            .Vars(14) = oBatchInfo.Seg2100C_NM1(5)
+            .Vars(15) = oBatchInfo.Seg2100C_NM1(9)
             .Vars(16) = msAppointmentID : .VarFormat(16) = TransTypeFormat.DBString
             .Vars(17) = msEncounterID : .VarFormat(17) = TransTypeFormat.DBString
             ' batch_id is always inserted as null for these records.
             .Vars(18) = Nothing : .VarFormat(18) = TransTypeFormat.DBString
             .Vars(19) = "99"
-            .Vars(20) = oBatchInfo.get_Seg2100B_NM1(3)
-            .Vars(21) = oBatchInfo.get_Seg2100B_NM1(4)
-            .Vars(22) = oBatchInfo.get_Seg2100B_NM1(5)
+            .Vars(20) = oBatchInfo.Seg2100B_NM1(3)
+            .Vars(21) = oBatchInfo.Seg2100B_NM1(4)
+            .Vars(22) = oBatchInfo.Seg2100B_NM1(5)
             ' resp_status gets "A" only when the mode string is "E"; for any other mode it is
             ' stored as null.
             If msNewReferralMode = "E" Then

@@ -457,7 +457,7 @@ Partial Friend Class frmNewReferralEntry
             'overwrite records in laReults with updated values
             loSb.Clear().Append("  Section :-  Processing trasaction on person left join mstr_lists ")
             llStatus = mcMisc.Process(mcODBC.DBLoadArray(loTransType, laResults, llNbrRows, llRowCount, Nothing))
-            FilterByPersonPayerID(laResults, 17, llRowCount)
+            FilterByPersonPayerID(laResults, 16, llRowCount)
             If llRowCount = 1 Then    '-- Trap Error
                 oBatchInfo.Seg2100C_TRN(1) = "1"
                 ' person_nbr is left-padded with zeros to 10 characters. For example "12345"

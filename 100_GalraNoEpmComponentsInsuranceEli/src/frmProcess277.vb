@@ -314,12 +314,12 @@ Partial Friend Class frmProcess277
         With mcMisc
             'setup the form's buttons
             'draw the desired buttons on the form
-            .SetupCommandButton(cmdOK, "")
-            .SetupCommandButton(cmdCancel, "")
+            Images.MITAREXImages.SetupCommandButton(cmdOK, "")
+            Images.MITAREXImages.SetupCommandButton(cmdCancel, "")
 
             'display the image
             'draw the image on the form
-            .SetupImage(imgImage, "ELIGIBILITY")
+            Images.MITAREXImages.SetupImage(imgImage, "ELIGIBILITY")
         End With
 
         'assign the icon to the form
@@ -539,7 +539,7 @@ Partial Friend Class frmProcess277
                         Dim oRulesXML As System.Xml.XmlDocument
                         'the demo mode is intended to create a fake response
 
-                        oRulesXML = oRTTServer.CheckEligRefRules(msPayerID, GalraNo.Epm.Components.Insurance.Rts.NGEPMCRTTServer.TransactionType.ngStatusRequest, Err)
+                        oRulesXML = oRTTServer.CheckEligRefRules(msPayerID, GalraNo.Epm.Components.Insurance.Rts.NGEPMCRTTServer.TransactionType.ngClaimStatus, Err)
                         If oRulesXML Is Nothing Then
                             sErrDesc = "Error retrieving claim status rules"
                             cbWorkingPayload = CreateFakeError277x12(oBatchInfo, sErrDesc)
@@ -1230,11 +1230,11 @@ L1:
 
         oBatchInfo.Seg2100C_NM1(1) = ngIDCodeQual1Provider  ' "1P"
         oBatchInfo.Seg2100C_NM1(2) = "2"
-        oBatchInfo.Seg2100C_NM1(3) = Left(masClaimSqlHold(8, 1), miNM103Len)    ' Surg group ID or Prac name  (8 100, Pos 4.2)
+        oBatchInfo.Seg2100C_NM1(3) = Strings.Left(masClaimSqlHold(8, 1), miNM103Len)    ' Surg group ID or Prac name  (8 100, Pos 4.2)
         ' Institutional (UB92) claims with an override practice name use it in place of
         ' phys_org_name.
         If Len(masClaimSqlHold(44, 1)) > 0 And masClaimSqlHold(2, 1) = ngFormInst Then
-            oBatchInfo.Seg2100C_NM1(3) = Left(masClaimSqlHold(44, 1), miNM103Len)      ' NM103- FACILITY NAME - ub92_override_pract_nm
+            oBatchInfo.Seg2100C_NM1(3) = Strings.Left(masClaimSqlHold(44, 1), miNM103Len)      ' NM103- FACILITY NAME - ub92_override_pract_nm
         End If
 
         CreateNM1BillingProvNonPerson = True
@@ -1276,8 +1276,8 @@ L1:
 
         ' Physician last name, first name and middle initial. Last and first are cut to the NM103
         ' and NM104 lengths for the version.
-        oBatchInfo.Seg2100C_NM1(3) = Left(masClaimSqlHold(10, 1), miNM103Len)
-        oBatchInfo.Seg2100C_NM1(4) = Left(masClaimSqlHold(11, 1), miNM104Len)
+        oBatchInfo.Seg2100C_NM1(3) = Strings.Left(masClaimSqlHold(10, 1), miNM103Len)
+        oBatchInfo.Seg2100C_NM1(4) = Strings.Left(masClaimSqlHold(11, 1), miNM104Len)
         oBatchInfo.Seg2100C_NM1(5) = masClaimSqlHold(12, 1)      '  12 100, Pos 5
     End Function
 
@@ -1298,9 +1298,9 @@ L1:
         ' The name comes from the profile's 2100B NM103 value, or else from the submitter last
         ' name.
         If masClaimStatusSqlHold(2, 1) <> vbNullString Then
-            oBatchInfo.Seg2100B_NM1(3) = Left(masClaimStatusSqlHold(2, 1), miNM103Len)
+            oBatchInfo.Seg2100B_NM1(3) = Strings.Left(masClaimStatusSqlHold(2, 1), miNM103Len)
         Else
-            oBatchInfo.Seg2100B_NM1(3) = Left(masSubmitterSqlHold(1, 1), miNM103Len)     ' from submitter_last_name
+            oBatchInfo.Seg2100B_NM1(3) = Strings.Left(masSubmitterSqlHold(1, 1), miNM103Len)     ' from submitter_last_name
         End If
 
         ' The default is ETIN (46) with the group tax id. The profile's NM108 (column 5) and NM109
@@ -1404,7 +1404,7 @@ L1:
             For iIndex = 0 To UBound(ssuffUse)
                 If UCase(sSegment) = UCase(ssuffUse(iIndex)) Then
                     If bName = True Then
-                        GetNameCredentials = Left(sName, iRetval - 1)
+                        GetNameCredentials = Strings.Left(sName, iRetval - 1)
                     Else
                         GetNameCredentials = Mid(sName, iRetval + 1)
                     End If

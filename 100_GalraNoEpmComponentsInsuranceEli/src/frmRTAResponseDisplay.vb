@@ -99,7 +99,7 @@ Public Class frmRTAResponseDisplay
 
         MMLoadRTCAResponse()
 
-        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.MMClear, Nothing)
+        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing)
         System.Windows.Forms.Application.DoEvents()
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default

@@ -375,7 +375,7 @@ LalaLand:
 
         mbForceUnload = False
         ' turn off the status bar
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.NONE, Nothing)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing)
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 

@@ -27,6 +27,10 @@ Friend Module modEligRef
     ''' Global variables
     ''' </summary>
     ''' <remarks></remarks>
+    ' The signature an update of a practice row carries (who changed it and when), and the date
+    ' format a request's dates are written in (ccyymmdd, from the screen's mm/dd/ccyy).
+    Public Const sieUpdate As GalraNo.Epm.Components.Odbc.SignatureFormat = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigPartial
+    Public Const DBFormatDate As GalraNo.Epm.Components.Odbc.TransTypeFormat = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateBizDocsList
     Public msTransactionSuccessful As String
     Public miCPT4sAllowed As Short
     Public miDiagsAllowed As Short
@@ -216,3 +220,12 @@ vbErrorHandler:
 #End Region
 
 End Module
+
+''' <summary>
+''' The report messages this part posts to the playbook: the eligibility submit report and the claim
+''' status report.
+''' </summary>
+Friend NotInheritable Class QBCodes
+    Public Const EligRefTransAsol As GalraNo.Epm.Components.Playbook.QBCalls = GalraNo.Epm.Components.Playbook.QBCalls.ngWRRptEligibilitySubmit
+    Public Const EligRefClaimStatus As GalraNo.Epm.Components.Playbook.QBCalls = GalraNo.Epm.Components.Playbook.QBCalls.mmWRRptClaimStatus
+End Class

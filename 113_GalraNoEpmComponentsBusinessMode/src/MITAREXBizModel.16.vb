@@ -282,6 +282,10 @@ Partial Public Class MITAREXBizModel
         ngActionInsert = 1
         ngActionUpdate = 2
         ngActionDelete = 3
+        ' Another version's names (173 NgEpmWrapper).
+        AM_INSERT = ngActionInsert
+        AM_UPDATE = ngActionUpdate
+        AM_DELETE = ngActionDelete
     End Enum
 
     Public Enum BizModelApplicationMode

@@ -276,6 +276,8 @@ Public Class MITAREXBusinessEnums
         ' An action was started and goes on elsewhere; no data was found.
         mmReturnCodeActionInitiated = 11
         mmReturnCodeNoData = 12
+        ' Another version's name (173 NgEpmWrapper) for success.
+        MITAREX_OK = mmReturnCodeSuccess
     End Enum
 
     ' The state of a record held in memory (NGEPMCMRNType.RecordPhase): unchanged, new or changed.

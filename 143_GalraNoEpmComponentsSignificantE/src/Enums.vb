@@ -249,6 +249,10 @@ Public Enum EventIDConstants
 	etElecTransactionSale = mmCCSaleProcessed
 	etElecTransactionVoid = mmCCVoidProcessed
 	etElecTransactionCredit = mmCCCreditProcessed
+	' Another version's names (033 InsuranceRts): an eligibility inquiry and a new referral request
+	' sent (the event's message says whether it was sent or answered).
+	ngEligibilityInquiry = mmEligibilityInquiryIssue
+	ngNewReferralRequestSent = mmReferralRequestIssue
 End Enum
 
 
@@ -286,6 +290,8 @@ Public Enum SourceIDConstants
 	' Another version's names (178 PaymentProcessing): the first and second source slots.
 	etSourceID1 = 1
 	etSourceID2 = 2
+	' Another version's name (033 InsuranceRts): the patient's person id.
+	ngPatientPersonID = mmSourcePersonID
 End Enum
 
 ''' <summary>

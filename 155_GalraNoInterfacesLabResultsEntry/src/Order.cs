@@ -1,4 +1,4 @@
-namespace GalraNo.Interfaces.LabResultsEntry
+﻿namespace GalraNo.Interfaces.LabResultsEntry
 {
     using GalraNo.Core;
 	using System;
@@ -453,6 +453,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 			using (DatabaseClient dbClient = db.DatabaseClient)
 			{
 				SmartDataReader dr = new SmartDataReader(strSql, dbClient, paramList.ToArray());
+				dr.Read();
 
 				m_EnterpriseID = dr[0].GetString();
 				m_PracticeID = dr[1].GetString();

@@ -644,7 +644,7 @@ Public Class NGEPMCDB
            DBFormat = moDB.DBFormat(sItem, iType, bSwitch)
 	End Function
 
-       Public Function DBGetCodeFileDesc(ByVal sCodeListFile As String, ByVal sCodeValue As String, ByVal iFormat As Short, Optional ByVal vDelim As Object = Nothing) As String
+       Public Function DBGetCodeFileDesc(ByVal sCodeListFile As String, ByVal sCodeValue As String, Optional ByVal iFormat As Short = 0, Optional ByVal vDelim As Object = Nothing) As String
            CheckMisc()
            DBGetCodeFileDesc = moDB.DBGetCodeFileDesc(sCodeListFile, sCodeValue, iFormat, vDelim)
        End Function

@@ -290,6 +290,16 @@ Public Enum TransTypeFormat
     mmSQLDate = mmFormatDate
     mmSQLDateMS = mmFormatDateTimeDateTimeSS
     mmSQlImage = mmFormatBinary
+    ' Another version's names (033 InsuranceRts): quoted text, whole-number ids and dates; the
+    ' other four have no counterpart here and keep numbers of their own.
+    VARWITHQUOTE = mmFormatText
+    ngTextType = mmFormatText
+    ngLongID = mmFormatInt
+    ngDate = mmFormatDate
+    ngStdStringSigned = 189
+    NoQuotesWithCommaIfNotNull = 190
+    eDateFormat = 191
+    ngDtGregorian = 192
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -313,6 +323,13 @@ Public Enum SignatureFormat
     iSignup = mmSigFull
     ' Another version's name (178 PaymentProcessing): who created the row and when, on an insert.
     mm2003QCSignature = mmSigFull
+    ' Another version's names (033 InsuranceRts): no signature, and four signatures with no
+    ' counterpart here (an update still records who changed the row and when).
+    ngNoSignature = mmSigNone
+    CUSTOMUSERWHEREDATE = -4
+    ModuleNameOnly = -5
+    ngSingleSequence = -6
+    Current_User_ID_With_Comma_First = -7
 End Enum
 
 ''' <summary>

@@ -1318,5 +1318,12 @@ Public Enum PreferenceKeyID As Integer
     PRACTICE_SCHED_UI_APPT_INTERVAL = 1035
     ' Significant events (235 SystemForms): Playbook event 195 starts checked for the practice.
     Playbook_FS = 1036
+    ' Real-time eligibility (033 InsuranceRts): the sending entity's name suffix in the 270, one 271
+    ' submission a payer, and the three lists of service type codes a 271 report shows.
+    ngpk_SendingEntityNameSuffix = 9301
+    OnlyOneSubmissionPerPayerFor271 = 9302
+    CoreHCPVerifyServiceCode1 = 9303
+    CoreHCPVerifyServiceCode2 = 9304
+    CoreHCPVerifyServiceCode3 = 9305
 
 End Enum

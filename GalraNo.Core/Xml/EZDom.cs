@@ -251,9 +251,12 @@ namespace GalraNo.Core.Xml
             return current;
         }
 
-        /// <summary>Adds a new child element, in this element's namespace.</summary>
+        /// <summary>Adds a new child element, in this element's namespace (a path: the last step, under the others found or made).</summary>
         public EZNode CreateNode(string name)
         {
+            int slash = name.LastIndexOf('/');
+            if (slash > 0)
+                return QueryCreateNode(name.Substring(0, slash)).CreateNode(name.Substring(slash + 1));
             string ns = InnerNode is XmlDocument ? string.Empty : InnerNode.NamespaceURI;
             XmlElement e = Document.CreateElement(name, ns);
             InnerNode.AppendChild(e);
@@ -272,9 +275,11 @@ namespace GalraNo.Core.Xml
             return n;
         }
 
-        /// <summary>The first child element with the name, created when there is none.</summary>
+        /// <summary>The first child element with the name (the node at the path), created when there is none.</summary>
         public EZNode QueryCreateNode(string name)
         {
+            if (name.IndexOf('/') >= 0)
+                return new EZNode(SelectSingleNode(name) ?? CreatePath(name));
             foreach (XmlNode child in InnerNode.ChildNodes)
                 if (child.NodeType == XmlNodeType.Element && (child.Name == name || child.LocalName == name))
                     return new EZNode(child);

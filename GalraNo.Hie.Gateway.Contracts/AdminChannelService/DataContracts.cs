@@ -243,3 +243,6 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
 }
 
 namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts { internal static class NamespaceMarker { } }
+namespace GalraNo.Hie.Gateway.Contracts.DataContracts { internal static class NamespaceMarker { } }
+namespace GalraNo.Hie.Gateway.Contracts.FileSystem { internal static class NamespaceMarker { } }
+namespace GalraNo.Hie.Gateway.Contracts.Windows { internal static class NamespaceMarker { } }

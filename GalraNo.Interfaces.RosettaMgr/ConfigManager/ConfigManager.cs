@@ -51,6 +51,9 @@ namespace GalraNo.Interfaces.RosettaMgr
 
         public FTPConfiguration FTPConfiguration { get; private set; }
 
+        /// <summary>The install profile (rosettaSection/general/@profile); empty when none is set.</summary>
+        public string Profile { get; set; }
+
         /// <summary>Reads the file; false when it is missing or not a Rosetta configuration.</summary>
         public bool LoadConfig()
         {
@@ -76,6 +79,7 @@ namespace GalraNo.Interfaces.RosettaMgr
             }
 
             General = GeneralSettings.FromXml(section.Element("general"));
+            Profile = section.Element("general") == null ? string.Empty : ((string)section.Element("general").Attribute("profile") ?? string.Empty);
             // A file without a database element (before the single-database conversion) has none.
             Database = section.Element("database") == null ? null : DatabaseInfo.FromXml(section.Element("database"));
             Agents = new List<AgentInformation>();
@@ -105,6 +109,7 @@ namespace GalraNo.Interfaces.RosettaMgr
                 document.Root.Add(section);
             }
             Replace(section, General.ToXml());
+            if (!string.IsNullOrEmpty(Profile)) section.Element("general").SetAttributeValue("profile", Profile);
             if (Database != null) Replace(section, Database.ToXml("database"));
             Replace(section, new XElement("agents", Agents.Select(a => a.ToXml(Database))));
             Replace(section, AlertSystemConfiguration.ToXml());
@@ -113,6 +118,11 @@ namespace GalraNo.Interfaces.RosettaMgr
         }
 
         public void SaveDatabase()
+        {
+            Save();
+        }
+
+        public void SaveProfile()
         {
             Save();
         }

@@ -4,6 +4,8 @@ using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
 using System.Xml.Linq;
+using GalraNo.Core;
+using GalraNo.Data;
 using GalraNo.Interfaces.Installation.CommandLine;
 using GalraNo.Interfaces.Installation.Contracts.Configuration;
 using GalraNo.Interfaces.Installation.Contracts.Core;
@@ -144,16 +146,55 @@ namespace GalraNo.Interfaces.Installation.Tests
             Assert.True(File.Exists(Path.Combine(installPath, "Agent.dll")));
         }
 
-        /// <summary>Each way a silent command line is refused: no operation, a mistyped install switch, an update without a folder.</summary>
-        [Theory]
-        [InlineData("--InstallPath=/nowhere")]
-        [InlineData("--Operation=Install --DBServerName=srv --Databse=db")]
-        [InlineData("--Operation=Update")]
-        public void SilentMode_RefusesABadCommandLine(string commandLine)
+        /// <summary>
+        /// Without --ServiceName a silent uninstall takes the main service from the installation's
+        /// database (option RosettaMainServiceName of NGSHARE / GalraNoShare.WindowsService), and
+        /// refuses to run when the database has none.
+        /// </summary>
+        [Fact]
+        public void SilentUninstall_WithoutServiceName_TakesTheServiceFromTheDatabase_OrRefusesToRun()
         {
-            DeploymentProcessState state = new SilentInstallManager().Execute(commandLine.Split(' '));
+            string installPath = MakeInstallation("srv.db.6");
+            var manager = new GalraNo.Interfaces.RosettaMgr.ConfigManager(ConfigFileHelper.CreateFullConfigPath(installPath));
+            manager.Load();
+            manager.Database = new GalraNo.Interfaces.RosettaMgr.ConfigManager.DatabaseInfo(Dsn, DbUser, DbPassword, "127.0.0.1", "interface58ud2");
+            manager.Save();
+            string[] args = { "--Operation=Uninstall", "--InstallPath=" + installPath };
 
-            Assert.Equal(DeploymentProcessStateStatus.ErrorExecuting, state.Status);
+            DeleteMainServiceOption();
+            DeploymentProcessState refused = new SilentInstallManager().Execute(args);
+            Assert.Equal(DeploymentProcessStateStatus.ErrorExecuting, refused.Status);
+            Assert.Empty(refused.Log);
+
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.Interfaces.Installation.Tests"), Dsn, DbUser, DbPassword))
+            {
+                db.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES (@app, @instance, @key, @value)",
+                    new SmartParam("@app", "NGSHARE"), new SmartParam("@instance", "GalraNoShare.WindowsService"),
+                    new SmartParam("@key", "RosettaMainServiceName"), new SmartParam("@value", "srv.db.6.RosettaService"));
+            }
+            try
+            {
+                DeploymentProcessState ran = new SilentInstallManager().Execute(args);
+                Assert.Contains(ran.Log, l => l.StartsWith("Stopping srv.db.6.RosettaService failed."));
+            }
+            finally
+            {
+                DeleteMainServiceOption();
+            }
+        }
+
+        // The local database that db/setup.sh makes.
+        private const string Dsn = "Interface58UD2";
+        private const string DbUser = "testuser";
+        private const string DbPassword = "<password>";
+
+        private static void DeleteMainServiceOption()
+        {
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.Interfaces.Installation.Tests"), Dsn, DbUser, DbPassword))
+            {
+                db.ExecuteNonQuery("DELETE FROM configuration_options WHERE app_name = @app AND instance_name = @instance AND key_name = @key",
+                    new SmartParam("@app", "NGSHARE"), new SmartParam("@instance", "GalraNoShare.WindowsService"), new SmartParam("@key", "RosettaMainServiceName"));
+            }
         }
 
         [Fact]

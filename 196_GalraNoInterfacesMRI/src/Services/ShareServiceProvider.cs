@@ -17,3 +17,5 @@ namespace GalraNo.Interfaces.MRI.Services
         }
     }
 }
+
+namespace GalraNo.Interfaces.MRI.Services.Installation { internal static class NamespaceMarker { } }

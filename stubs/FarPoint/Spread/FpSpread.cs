@@ -18,6 +18,7 @@ namespace FarPoint.Win.Spread
     public enum ScrollBarPolicy { AsNeeded, Always, Never }
     public enum ScrollBarTrackPolicy { Off, Vertical, Horizontal, Both }
     public enum SplitBoxPolicy { AsNeeded, Always, Never }
+    public enum TabStripPolicy { AsNeeded, Always, Never }
     public enum SelectionBlockOptions { None = 0, Cells = 1, Rows = 2, Columns = 4, Sheet = 8 }
     public enum CursorType { Normal, ColumnHeader, RowHeader, ColumnResize, RowResize, Locked }
     public enum InputMapMode { WhenFocused, WhenAncestorOfFocused }
@@ -218,6 +219,10 @@ namespace FarPoint.Win.Spread
         public bool ScrollBarMaxAlign { get; set; }
         public bool ScrollBarShowMax { get; set; } = true;
         public SelectionBlockOptions SelectionBlockOptions { get; set; } = SelectionBlockOptions.Cells;
+        /// <summary>When True, the selection stays shown while the control has no focus.</summary>
+        public bool RetainSelectionBlock { get; set; } = true;
+        public bool AllowUserZoom { get; set; } = true;
+        public TabStripPolicy TabStripPolicy { get; set; }
         public TipAppearance TextTipAppearance { get; set; } = new TipAppearance();
         public VisualStyles VisualStyles { get; set; }
         /// <summary>When True, a cell enters edit mode as soon as it becomes active.</summary>
@@ -575,6 +580,52 @@ namespace FarPoint.Win.Spread
                     var t = cell.Text;
                     if (exactMatch ? string.Equals(t, text, cmp) : t.IndexOf(text, cmp) >= 0) { MoveActiveCell(r, c); return; }
                 }
+        }
+
+        /// <summary>The visible rows of a sheet (or its PrintInfo row range) that print, one text line each.</summary>
+        private List<int> PrintRows(SheetView sheet)
+        {
+            var info = sheet.PrintInfo;
+            int first = info.PrintType == PrintType.CellRange ? info.RowStart : 0;
+            int last = info.PrintType == PrintType.CellRange ? info.RowEnd : sheet.RowCount - 1;
+            var rows = new List<int>();
+            for (int r = first; r <= last && r < sheet.RowCount; r++) if (sheet.Rows[r].Visible) rows.Add(r);
+            return rows;
+        }
+
+        private int RowsPerPage(Rectangle bounds) => Math.Max(1, bounds.Height / Font.Height);
+
+        /// <summary>How many pages the sheet takes when drawn into bounds by OwnerPrintDraw.</summary>
+        public int GetOwnerPrintPageCount(Graphics g, Rectangle bounds, int sheetIndex)
+        {
+            int n = PrintRows(Sheets[sheetIndex]).Count;
+            return Math.Max(1, (n + RowsPerPage(bounds) - 1) / RowsPerPage(bounds));
+        }
+
+        /// <summary>Draws one page (from 1) of the sheet into bounds as a plain table.</summary>
+        public void OwnerPrintDraw(Graphics g, Rectangle bounds, int sheetIndex, int page)
+        {
+            var sheet = Sheets[sheetIndex];
+            var rows = PrintRows(sheet);
+            int per = RowsPerPage(bounds);
+            float y = bounds.Top;
+            for (int i = (page - 1) * per; i < rows.Count && i < page * per; i++)
+            {
+                float x = bounds.Left;
+                if (sheet.PrintInfo.ShowRowHeaders && sheet.RowHeaderVisible)
+                {
+                    g.DrawString(sheet.RowHeader.Cells[rows[i], 0].Text, Font, Brushes.Black, x, y);
+                    x += sheet.RowHeader.Columns[0].Width;
+                }
+                for (int c = 0; c < sheet.ColumnCount; c++)
+                {
+                    if (!sheet.Columns[c].Visible) continue;
+                    var cell = sheet.DataArea.FindCell(sheet.Rows[rows[i]], sheet.Columns[c]);
+                    g.DrawString(cell?.Text ?? "", Font, Brushes.Black, x, y);
+                    x += sheet.Columns[c].Width;
+                }
+                y += Font.Height;
+            }
         }
 
         /// <summary>Prints the sheet's visible cells (or the PrintInfo row range) as a plain table.</summary>

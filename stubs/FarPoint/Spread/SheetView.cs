@@ -18,6 +18,10 @@ namespace FarPoint.Win.Spread
     public enum OperationMode { Normal, ReadOnly, RowMode, SingleSelect, MultiSelect, ExtendedSelect }
     public enum GridLineType { None, Flat, Raised, Lowered, Solid }
     public enum PrintType { All, CellRange, CurrentPage, PageRange }
+    /// <summary>What a header shows where it has no text of its own.</summary>
+    public enum HeaderAutoText { Blank, Numbers, Letters }
+    /// <summary>How a selection is shown: in the selection colours, through the selection renderer, both or not at all.</summary>
+    public enum SelectionStyles { None = 0, SelectionColors = 1, SelectionRenderer = 2, Both = 3 }
 
     public class GridLine
     {
@@ -51,6 +55,9 @@ namespace FarPoint.Win.Spread
         public bool ShowColor { get; set; } = true;
         public bool UseMax { get; set; } = true;
         public bool ShowGrid { get; set; } = true;
+        public bool ShowRowHeaders { get; set; } = true;
+        public bool UseSmartPrint { get; set; }
+        public float ZoomFactor { get; set; } = 1f;
     }
 
     public class SortInfo
@@ -158,6 +165,16 @@ namespace FarPoint.Win.Spread
             }
         }
         public T this[int index] => Get(index);
+        /// <summary>The items from index to index2, set together.</summary>
+        public AxisRange this[int index, int index2]
+        {
+            get
+            {
+                var items = new List<AxisItem>();
+                for (int i = index; i <= index2; i++) items.Add(Get(i));
+                return new AxisRange(items);
+            }
+        }
         public T Get(int index) { if (index < 0 || index >= Items.Count) throw new ArgumentOutOfRangeException(nameof(index)); return Items[index]; }
         public int IndexOf(T item) => Items.IndexOf(item);
         public void Add(int index, int count)
@@ -177,6 +194,18 @@ namespace FarPoint.Win.Spread
         }
         public IEnumerator<T> GetEnumerator() => Items.GetEnumerator();
         System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() => GetEnumerator();
+    }
+
+    /// <summary>A run of rows or columns whose settings are set together.</summary>
+    public class AxisRange
+    {
+        private readonly List<AxisItem> items;
+        internal AxisRange(List<AxisItem> items) { this.items = items; }
+        public bool Resizable { get => items.All(i => i.Resizable); set { foreach (var i in items) i.Resizable = value; } }
+        public ICellType CellType { get => items.Count == 0 ? null : items[0].CellType; set { foreach (var i in items) i.CellType = value; } }
+        public Color BackColor { get => items.Count == 0 ? Color.Empty : items[0].BackColor; set { foreach (var i in items) i.BackColor = value; } }
+        /// <summary>The height of rows (of a row range).</summary>
+        public float Height { get => items.Count == 0 ? 0f : ((Row)items[0]).Height; set { foreach (var i in items) ((Row)i).Height = value; } }
     }
 
     public class RowCollection : AxisCollection<Row>
@@ -214,6 +243,9 @@ namespace FarPoint.Win.Spread
         public Cells Cells { get; }
         public StyleInfo DefaultStyle { get; set; } = new StyleInfo();
         public bool Visible { get; set; } = true;
+        public HeaderAutoText AutoText { get; set; } = HeaderAutoText.Numbers;
+        public int RowCount { get => Rows.Count; set => Rows.Count = value; }
+        public int ColumnCount { get => Columns.Count; set => Columns.Count = value; }
 
         internal Cell GetCell(int row, int column)
         {
@@ -326,15 +358,48 @@ namespace FarPoint.Win.Spread
 
     public class AxisModel
     {
-        private readonly ColumnCollection columns;
-        internal AxisModel(ColumnCollection columns) { this.columns = columns; }
-        public void SetResizable(int index, bool value) { columns[index].Resizable = value; }
+        private readonly Func<int, AxisItem> item;
+        private readonly Func<IEnumerable<AxisItem>> all;
+        internal AxisModel(ColumnCollection columns) { item = i => columns[i]; all = () => columns.Items; }
+        internal AxisModel(RowCollection rows) { item = i => rows[i]; all = () => rows.Items; }
+        /// <summary>Index -1 sets every row or column.</summary>
+        public void SetResizable(int index, bool value)
+        {
+            if (index == -1) { foreach (var a in all()) a.Resizable = value; }
+            else item(index).Resizable = value;
+        }
+    }
+
+    /// <summary>The spans of one area.</summary>
+    public class SpanModel
+    {
+        private readonly Action<int, int, int, int> add;
+        internal SpanModel(Action<int, int, int, int> add) { this.add = add; }
+        public void Add(int row, int column, int rowCount, int columnCount) { add(row, column, rowCount, columnCount); }
     }
 
     public class SheetModels
     {
-        internal SheetModels(SheetView sheet) { ColumnAxis = new AxisModel(sheet.Columns); }
+        internal SheetModels(SheetView sheet)
+        {
+            ColumnAxis = new AxisModel(sheet.Columns);
+            RowAxis = new AxisModel(sheet.Rows);
+            ColumnHeaderSpan = new SpanModel(sheet.AddColumnHeaderSpanCell);
+        }
         public AxisModel ColumnAxis { get; }
+        public AxisModel RowAxis { get; }
+        public SpanModel ColumnHeaderSpan { get; }
+    }
+
+    /// <summary>The styles that alternate over the data rows: row r takes style r % Count.</summary>
+    public class AlternatingRowCollection
+    {
+        private readonly List<StyleInfo> styles = new List<StyleInfo>();
+        public StyleInfo this[int index]
+        {
+            get { while (styles.Count <= index) styles.Add(new StyleInfo()); return styles[index]; }
+        }
+        public int Count => styles.Count;
     }
 
     public class SheetView : ISupportInitialize, IDisposable
@@ -391,6 +456,10 @@ namespace FarPoint.Win.Spread
         public Color LockForeColor { get; set; } = Color.Empty;
         public int FrozenRowCount { get; set; }
         public int FrozenColumnCount { get; set; }
+        public AlternatingRowCollection AlternatingRows { get; } = new AlternatingRowCollection();
+        public HeaderAutoText ColumnHeaderAutoText { get => ColumnHeader.AutoText; set => ColumnHeader.AutoText = value; }
+        public HeaderAutoText RowHeaderAutoText { get => RowHeader.AutoText; set => RowHeader.AutoText = value; }
+        public SelectionStyles SelectionStyle { get; set; } = SelectionStyles.Both;
 
         public int RowCount { get => Rows.Count; set => Rows.Count = value; }
         public int ColumnCount { get => Columns.Count; set => Columns.Count = value; }
@@ -473,6 +542,22 @@ namespace FarPoint.Win.Spread
         public bool GetColumnVisible(int column) => Columns[column].Visible;
         public void SetColumnVisible(int column, bool visible) { Columns[column].Visible = visible; OnLayoutChanged(); }
         public bool GetRowVisible(int row) => Rows[row].Visible;
+        public float GetPreferredRowHeight(int row) => Rows[row].GetPreferredHeight();
+        public void SetMultipleColumnWidths(int column, int count, float width)
+        {
+            for (int c = column; c < column + count && c < ColumnCount; c++) Columns[c].Width = width;
+            OnLayoutChanged();
+        }
+        public void SetMultipleRowHeights(int row, int count, float height)
+        {
+            for (int r = row; r < row + count && r < RowCount; r++) Rows[r].Height = height;
+            OnLayoutChanged();
+        }
+        /// <summary>Index -1 sets every row.</summary>
+        public void SetRowSizeable(int row, bool value) => Models.RowAxis.SetResizable(row, value);
+        /// <summary>Index -1 sets every column.</summary>
+        public void SetColumnSizeable(int column, bool value) => Models.ColumnAxis.SetResizable(column, value);
+        public void SetValue(int row, int column, object value) { Cells[row, column].Value = value; }
 
         public void SetOutlineBorder(CellRange range, IBorder border)
         {

@@ -114,6 +114,7 @@ namespace Infragistics.Win
         public object Image { get; set; }
         public Image ImageBackground { get; set; }
         public Cursor Cursor { get; set; }
+        public BackHatchStyle BackHatchStyle { get; set; }
         public FontData FontData { get; private set; } = new FontData();
         public bool HasFontData => FontData.ShouldSerialize();
         public object Clone() { var a = (Appearance)MemberwiseClone(); a.FontData = (FontData)FontData.MemberwiseCloneData(); return a; }

@@ -312,8 +312,8 @@ namespace GalraNo.GaldaRel.UI
                 // practice.
                 m_CurrentRequest.PracticeId = m_EmrPracticeId;
                 m_CurrentRequest.LoadChildren(cdb);
-                m_SubCategories = new Communications.MsgSubCategoriesCollection(cdb, Communications.MessageCategories.Refill, m_NxPracticeId);
-                m_OnlineIds = new Communications.OnlineIdentitiesCollection(cdb, Communications.MessageCategories.Refill, m_NxPracticeId);
+                m_SubCategories = new Communications.MsgSubCategoriesCollection(cdb, MessageCategories.Refill, m_NxPracticeId);
+                m_OnlineIds = new Communications.OnlineIdentitiesCollection(cdb, MessageCategories.Refill, m_NxPracticeId);
 
                 //load the patient data
                 try

@@ -15,7 +15,6 @@ using GalraNo.GaldaRel.Contracts;
 using GalraNo.GaldaRel.Core;
 using GalraNo.GaldaRel.Data;
 using GalraNo.GaldaRel.ProviderServices;
-using GalraNo.GaldaRel.UI.Communications;
 using GalraNo.Util;
 using Label = System.Windows.Forms.Label;
 using ComboBox = System.Windows.Forms.ComboBox;

@@ -227,7 +227,7 @@ namespace GalraNo.GaldaRel.UI
         /// Left empty so that opening this form does not run the base configuration check. This
         /// form is the one used to configure the practice.
         /// </summary>
-        protected override void CheckIfGaldaRelConfigured()
+        protected override void CheckIfNextMDConfigured()
         {
         }
 

@@ -18,7 +18,7 @@ namespace GalraNo.GaldaRel.UI
         #region Variables
 
         private System.Windows.Forms.Panel m_pnlFormFill;
-        private GalraNo.GaldaRel.UI.ocxProviderList m_ocxProviders;
+        private ocxProviderList m_ocxProviders;
         private System.Windows.Forms.Panel m_pnlFormTop;
         private System.Windows.Forms.Panel m_pnlFormLeft;
         private System.Windows.Forms.Panel m_pnlFormRight;
@@ -51,7 +51,7 @@ namespace GalraNo.GaldaRel.UI
         {
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(frmProviders));
             this.m_pnlFormFill = new System.Windows.Forms.Panel();
-            this.m_ocxProviders = new GalraNo.GaldaRel.UI.ocxProviderList();
+            this.m_ocxProviders = new ocxProviderList();
             this.m_pnlFormTop = new System.Windows.Forms.Panel();
             this.m_lblSubCaption = new System.Windows.Forms.Label();
             this.m_picProvider = new System.Windows.Forms.PictureBox();

@@ -1082,7 +1082,7 @@ namespace GalraNo.GaldaRel.UI
 			}
 		}
 
-		public Communications.MessageCategories Category
+		public MessageCategories Category
 		{
 			get
 			{

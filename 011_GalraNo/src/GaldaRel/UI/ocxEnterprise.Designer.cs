@@ -44,7 +44,7 @@ namespace GalraNo.GaldaRel.UI
         /// <param name="command">
         /// After this method is called, the passed command will have been executed.
         /// </param>
-        private void DoCmd(GalraNo.GaldaRel.Contracts.ICommand command)
+        private void DoCmd(ICommand command)
         {
             UndoManager undoManager=(UndoManager)GetService(typeof(UndoManager));
 

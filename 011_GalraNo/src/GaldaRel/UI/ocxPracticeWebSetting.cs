@@ -41,7 +41,7 @@ namespace GalraNo.GaldaRel.UI
 		/// execute the command on the undo/redo stack if we are using one, else just do it.
 		/// </summary>
 		/// <param name="command"></param>
-		private void DoCmd( GalraNo.GaldaRel.Contracts.ICommand command) {
+		private void DoCmd( ICommand command) {
 			// Without an UndoManager service, undoable commands still run but cannot be undone.
 			if (command is GalraNo.GaldaRel.Contracts.IUndoableCommand) {
 				UndoManager mgr = (UndoManager) GetService( typeof( UndoManager));

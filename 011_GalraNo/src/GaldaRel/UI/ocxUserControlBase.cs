@@ -10,8 +10,30 @@ namespace GalraNo.GaldaRel.UI
 	/// Base of the portal's user controls: the session, the control's strings loaded when it loads, and
 	/// a grid's layout (column order, widths, sort) kept per user, screen and control.
 	/// </summary>
-	internal class ocxUserControlBase : UserControl
+	public class ocxUserControlBase : UserControl, IServiceConsumer, IServiceProvider
 	{
+		private IServiceProvider m_ServiceProvider;
+
+		/// <summary>The control's own container first, then the provider the host set.</summary>
+		protected override object GetService(Type service)
+		{
+			object retVal = base.GetService(service);
+			if (retVal == null && m_ServiceProvider != null)
+				retVal = m_ServiceProvider.GetService(service);
+			return retVal;
+		}
+
+		IServiceProvider IServiceConsumer.ServiceProvider
+		{
+			get { return m_ServiceProvider; }
+			set { m_ServiceProvider = value; }
+		}
+
+		object IServiceProvider.GetService(Type serviceType)
+		{
+			return GetService(serviceType);
+		}
+
 		/// <summary>Gets a reference to the application's session object.</summary>
 		protected GaldaRelSessionGlobals Session
 		{

@@ -13,23 +13,23 @@ namespace GalraNo.NextMD.UI
     /// </summary>
     internal sealed class ApptRespObjectModel
     {
-        private GalraNo.NextMD.Appointments.EPMAppointmentCollection m_EPMAppointment;
-        private GalraNo.NextMD.Practice.NextMDPractice m_NxPractice;
-        private GalraNo.NextMD.Practice.NextMDLocationCollection m_Locations;
-        private Dictionary<string, GalraNo.NextMD.Practice.NextMDLocation> m_LocationIndex;
-        private Dictionary<string, GalraNo.NextMD.Communications.NextMDRoutingTreeNode> m_ProviderIndex;
+        private EPMAppointmentCollection m_EPMAppointment;
+        private NextMDPractice m_NxPractice;
+        private NextMDLocationCollection m_Locations;
+        private Dictionary<string, NextMDLocation> m_LocationIndex;
+        private Dictionary<string, NextMDRoutingTreeNode> m_ProviderIndex;
 
-        public void Fetch(ClientDatabaseConnection cdb, string epmApptId, GalraNo.NextMD.Appointments.NextMDAppointmentRequest apptReq)
+        public void Fetch(ClientDatabaseConnection cdb, string epmApptId, NextMDAppointmentRequest apptReq)
         {
 
             GalraNo.NextMD.Data.EPMResourcesData resource = new GalraNo.NextMD.Data.EPMResourcesData();
 
             // get appointment information
-            m_EPMAppointment = new GalraNo.NextMD.Appointments.EPMAppointmentCollection(cdb, epmApptId);
+            m_EPMAppointment = new EPMAppointmentCollection(cdb, epmApptId);
             // get practice record
-            m_NxPractice = new GalraNo.NextMD.Practice.NextMDPractice(cdb, apptReq.EmrPracticeId);
+            m_NxPractice = new NextMDPractice(cdb, apptReq.EmrPracticeId);
             // get locations
-            m_Locations = new GalraNo.NextMD.Practice.NextMDLocationCollection(cdb, m_NxPractice);
+            m_Locations = new NextMDLocationCollection(cdb, m_NxPractice);
             // The index lets TranslateLocationId resolve ids by key instead of scanning the
             // collection each call.
             m_LocationIndex = m_Locations.ToDictionary();
@@ -41,7 +41,7 @@ namespace GalraNo.NextMD.UI
             // name.
             if (m_LocationIndex.ContainsKey(id))
             {
-                GalraNo.NextMD.Practice.NextMDLocation loc = m_LocationIndex[id];
+                NextMDLocation loc = m_LocationIndex[id];
                 return loc.Name;
             }
             return null;

@@ -12,16 +12,16 @@ namespace GalraNo.NextMD.UI
         private object m_Data;
         private ListSortDirection m_CurrentSortDir;
         private string m_CurrentSelectionId = string.Empty;
-        private Communications.MessageCategories m_CurrentCategory;
+        private MessageCategories m_CurrentCategory;
 
         public ctlEmrWorkFlowGenericGrid()
         {
             InitializeComponent();
             
-            m_CurrentCategory = Communications.MessageCategories.Inbox;
+            m_CurrentCategory = MessageCategories.Inbox;
             lblCurrentBranch.Text = String.Empty;
             lblNoItems.Text = String.Empty;
-            FormatGrid(Communications.MessageCategories.myQueue);
+            FormatGrid(MessageCategories.myQueue);
             // The Received column index is handed to the base class as unrestricted, which matches
             // the column that CellFormatting leaves unmasked.
             SetUnresrtictedColumns(new int[] { m_colReceived.Index });
@@ -44,7 +44,7 @@ namespace GalraNo.NextMD.UI
             } 
         }
 
-        public Communications.MessageCategories CurrentCategory { get { return m_CurrentCategory; } }
+        public MessageCategories CurrentCategory { get { return m_CurrentCategory; } }
 
         public NGWebObject CurrentItem
         {
@@ -55,7 +55,7 @@ namespace GalraNo.NextMD.UI
             }
         }
 
-        public void PopulateControlWithData(Communications.MessageCategories currentCategory, Communications.UserRoutingRule rule, string nxPracticeId)
+        public void PopulateControlWithData(MessageCategories currentCategory, Communications.UserRoutingRule rule, string nxPracticeId)
         {
             try
             {
@@ -70,7 +70,7 @@ namespace GalraNo.NextMD.UI
             }
         }
 
-        public void PopulateControlWithData(Communications.MessageCategories currentCategory, Communications.UserRoutingRulesCollection rules, string nxPracticeId)
+        public void PopulateControlWithData(MessageCategories currentCategory, Communications.UserRoutingRulesCollection rules, string nxPracticeId)
         {
             try
             {
@@ -85,7 +85,7 @@ namespace GalraNo.NextMD.UI
             }
         }
 
-        public void PopulateControlWithData(Data.ClientDatabaseConnection cdb, Communications.MessageCategories currentCategory, Communications.UserRoutingRulesCollection rules, string nxPracticeId)
+        public void PopulateControlWithData(Data.ClientDatabaseConnection cdb, MessageCategories currentCategory, Communications.UserRoutingRulesCollection rules, string nxPracticeId)
         {
             try
             {
@@ -97,7 +97,7 @@ namespace GalraNo.NextMD.UI
                 m_CurrentCategory = currentCategory;
                 switch (currentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         m_Data = new Templates.NextMDTemplateAssignmentCollection(cdb, nxPracticeId, Session.CurrentUser.Id, rules);
                         break;
                 }
@@ -105,7 +105,7 @@ namespace GalraNo.NextMD.UI
                 bool itemsExist = false;
                 switch (currentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         itemsExist = (m_Data as NextMDTemplateAssignmentCollection).Count != 0;
                         break;
                 }
@@ -154,7 +154,7 @@ namespace GalraNo.NextMD.UI
             }
         }
         
-        public void PopulateControlWithData(Data.ClientDatabaseConnection cdb, Communications.MessageCategories currentCategory, Communications.UserRoutingRule rule, string nxPracticeId)
+        public void PopulateControlWithData(Data.ClientDatabaseConnection cdb, MessageCategories currentCategory, Communications.UserRoutingRule rule, string nxPracticeId)
         {
             try
             {
@@ -163,17 +163,17 @@ namespace GalraNo.NextMD.UI
                 m_CurrentCategory = currentCategory;
                 switch (currentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         m_Data = new Templates.NextMDTemplateAssignmentCollection(cdb, nxPracticeId, new NextMDTemplateState[] { NextMDTemplateState.eReviewedOnPaper }, rule);
                         // In this overload the settings are recalled before the DataSource is
                         // bound. The sort is applied to m_Data itself, so it still affects the
                         // rows once they are bound.
                         RecallGridSettings();
                         break;
-                    case  Communications.MessageCategories.Appointments:
+                    case  MessageCategories.Appointments:
                         m_Data = GalraNo.NextMD.Appointments.NextMDAppointmentRequestCollection.GetByOnlineIdentity(cdb, nxPracticeId, rule.OnlineIdentityId, new [] { GalraNo.NextMD.Appointments.AppointmentStatuses.New, GalraNo.NextMD.Appointments.AppointmentStatuses.Grouped });
                         break;
-                    case Communications.MessageCategories.Inbox:
+                    case MessageCategories.Inbox:
                         m_Data = GalraNo.NextMD.Communications.NextMDCommunicationsCollection.GetByRecipient(cdb, nxPracticeId, rule.OnlineIdentityId, GalraNo.NextMD.Communications.DeliveryAddressType.Inbox, true, true, DateTime.MinValue);
                         break;
                 }
@@ -183,13 +183,13 @@ namespace GalraNo.NextMD.UI
                 bool itemsExist = false;
                 switch (currentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         itemsExist = (m_Data as NextMDTemplateAssignmentCollection).Count != 0;
                         break;
-                    case Communications.MessageCategories.Appointments:
+                    case MessageCategories.Appointments:
                         itemsExist = (m_Data as GalraNo.NextMD.Appointments.NextMDAppointmentRequestCollection).Count != 0;
                         break;
-                    case Communications.MessageCategories.Inbox:
+                    case MessageCategories.Inbox:
                         itemsExist = (m_Data as GalraNo.NextMD.Communications.NextMDCommunicationsCollection).Count != 0;
                         break;
                 }
@@ -233,13 +233,13 @@ namespace GalraNo.NextMD.UI
             }
         }
 
-        private void FormatGrid(Communications.MessageCategories currentCategory)
+        private void FormatGrid(MessageCategories currentCategory)
         {
             try
             {
                 switch (currentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         // The designer adds four columns. Only when more than four exist is the
                         // grid reset to its four myQueue columns. Example: 4 designer columns plus
                         // Id and Name from another category makes 6, which triggers the reset;
@@ -257,18 +257,18 @@ namespace GalraNo.NextMD.UI
                             dataGridView1.Dock = DockStyle.Fill;
                         }
                         break;
-                    case Communications.MessageCategories.Appointments:
+                    case MessageCategories.Appointments:
                         // These categories append columns on each call without clearing first, so
                         // repeated populates add duplicate Id and Name columns until a myQueue
                         // format clears them.
                         dataGridView1.Columns.Add(new DGColumn("Id", "id"));
                         dataGridView1.Columns.Add(new DGColumn("Name", "Name"));
                         break;
-                    case Communications.MessageCategories.Group:
+                    case MessageCategories.Group:
                         dataGridView1.Columns.Add(new DGColumn("Id", "id"));
                         dataGridView1.Columns.Add(new DGColumn("Name", "Name"));
                         break;
-                    case Communications.MessageCategories.Inbox:
+                    case MessageCategories.Inbox:
                         dataGridView1.Columns.Add(new DGColumn("Id", "id"));
                         dataGridView1.Columns.Add(new DGColumn("Name", "Name"));
                         break;
@@ -295,7 +295,7 @@ namespace GalraNo.NextMD.UI
             {
                 switch (m_CurrentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         if (OnPatientSelected != null)
                         {
                             OnPatientSelected((dataGridView1.CurrentRow.DataBoundItem as NextMDTemplateAssignment).EMRPersonID);
@@ -322,7 +322,7 @@ namespace GalraNo.NextMD.UI
             {
                 switch (m_CurrentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         if (OnPatientSelected != null)
                         {
                             OnPatientSelected((dataGridView1.CurrentRow.DataBoundItem as NextMDTemplateAssignment).EMRPersonID);
@@ -347,7 +347,7 @@ namespace GalraNo.NextMD.UI
             {
                 switch (m_CurrentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         // The selection is saved by Id before sorting, because sorting m_Data
                         // reorders rows and would otherwise leave a different row highlighted.
                         StoreSelection();
@@ -447,7 +447,7 @@ namespace GalraNo.NextMD.UI
             {
                 switch (m_CurrentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         if (IsRestrictedItem((NGWebObject)dataGridView1.CurrentRow.DataBoundItem)) return;
                         if (OnFireGotoChart != null)
                         {
@@ -576,7 +576,7 @@ namespace GalraNo.NextMD.UI
 
             switch (m_CurrentCategory)
             {
-                case Communications.MessageCategories.myQueue:
+                case MessageCategories.myQueue:
                     rec = (NGWebObject)dataGridView1.CurrentRow.DataBoundItem;
                     break;
                 default:
@@ -599,7 +599,7 @@ namespace GalraNo.NextMD.UI
             {
                 switch (m_CurrentCategory)
                 {
-                    case Communications.MessageCategories.myQueue:
+                    case MessageCategories.myQueue:
                         if (OnPatientSelected != null)
                         {
                             OnPatientSelected((dataGridView1.CurrentRow.DataBoundItem as NextMDTemplateAssignment).EMRPersonID);
@@ -625,7 +625,7 @@ namespace GalraNo.NextMD.UI
 
             switch (m_CurrentCategory)
             {
-                case Communications.MessageCategories.myQueue:
+                case MessageCategories.myQueue:
                     rec = (NGWebObject)dataGridView1.CurrentRow.DataBoundItem;
                     break;
                 default:
@@ -692,7 +692,7 @@ namespace GalraNo.NextMD.UI
             if (dataGridView1.CurrentRow == null) return;
             switch (m_CurrentCategory)
             {
-                case Communications.MessageCategories.myQueue:
+                case MessageCategories.myQueue:
                     if (!Session.IsRestrictedItem((NGWebObject)dataGridView1.CurrentRow.DataBoundItem))
                     {
                         FireEvent((NGWebObject)dataGridView1.CurrentRow.DataBoundItem);

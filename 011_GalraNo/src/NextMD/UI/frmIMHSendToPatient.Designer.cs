@@ -52,7 +52,7 @@ namespace GalraNo.NextMD.UI
             this.m_ocxIMH.DragAndDropEventsEnabled = false;
             this.m_ocxIMH.ExpandAll = false;
             this.m_ocxIMH.Location = new System.Drawing.Point(13, 96);
-            this.m_ocxIMH.Mode = GalraNo.NextMD.UI.ocxPracticeIMHTreeView.Modes.Practice;
+            this.m_ocxIMH.Mode = ocxPracticeIMHTreeView.Modes.Practice;
             this.m_ocxIMH.Name = "m_ocxIMH";
             this.m_ocxIMH.ReadOnly = false;
             this.m_ocxIMH.SelectedId = -1;

@@ -29,7 +29,7 @@ namespace GalraNo.NextMD.UI
 		private void InitializeComponent()
 		{
 			this.components = new System.ComponentModel.Container();
-			this.m_DataLoader = new GalraNo.UI.ocxAsyncLoader();
+			this.m_DataLoader = new ocxAsyncLoader();
 			this.m_ilImages = new System.Windows.Forms.ImageList(this.components);
 			this.m_pnlBottom = new System.Windows.Forms.Panel();
 			this.m_chkShowHidden = new System.Windows.Forms.CheckBox();

@@ -26,7 +26,7 @@ namespace GalraNo.NextMD.UI
 		ProviderListDataModel m_Model;
 		string m_PracticeId;
 		bool m_ShowDeleted;
-		private GalraNo.UI.ocxAsyncLoader m_DataLoader;
+		private ocxAsyncLoader m_DataLoader;
     private ImageList m_ilImages;
     private Panel m_pnlBottom;
     private Panel m_pnlFill;
@@ -59,7 +59,7 @@ namespace GalraNo.NextMD.UI
 			set { m_PracticeId = value; }
 		}
 
-		void m_DataLoader_FetchData(object sender, GalraNo.UI.FetchDataEventArgs e)
+		void m_DataLoader_FetchData(object sender, FetchDataEventArgs e)
 		{
 			// Fetch most global data now to obviate having to show progress bar for subsequent smaller data fetches.
 
@@ -79,7 +79,7 @@ namespace GalraNo.NextMD.UI
 			}
 		}
 
-		void m_DataLoader_PopulateControls(object sender, GalraNo.UI.PopulateControlsEventArgs e)
+		void m_DataLoader_PopulateControls(object sender, PopulateControlsEventArgs e)
 		{
 			// Events must be turned off in order to avoid NGMD-3424 and NGMD-3443 that can occur
 			// by clearing the checkboxes in the list when first populating the list and that tend to occur

@@ -38,7 +38,7 @@ namespace GalraNo.NextMD.UI
 
         private System.Windows.Forms.Label m_lblSearch;
         private System.Windows.Forms.TextBox m_txtSearchString;
-        private GalraNo.NextMD.UI.NextMDConfig m_Config;
+        private NextMDConfig m_Config;
         private System.Windows.Forms.Button m_btnSearch;
 
         #endregion
@@ -1328,7 +1328,7 @@ namespace GalraNo.NextMD.UI
             this.m_btnSearch = new System.Windows.Forms.Button();
             this.m_txtSearchString = new System.Windows.Forms.TextBox();
             this.m_lblSearch = new System.Windows.Forms.Label();
-            this.m_Config = new GalraNo.NextMD.UI.NextMDConfig();
+            this.m_Config = new NextMDConfig();
             this.m_ToolTips = new System.Windows.Forms.ToolTip(this.components);
             this.m_sSummaryAllGroups = new LocalizableString();
             this.m_sSummaryAllUsers = new LocalizableString();

@@ -754,6 +754,12 @@ namespace GalraNo.NextMD.Messages
             }
         }
 
+        /// <summary>A notification without a type of its own: information.</summary>
+        public void FireEvent(string msg)
+        {
+            FireEvent(msg, enumQueueProcessorMessageType.Information);
+        }
+
         /// <summary>
         /// Raises OnEvent and, when file logging is on, writes the message at a level chosen by
         /// message type. Polling start and end go to Protocol, errors go to Error, the listed

@@ -93,7 +93,7 @@ namespace GalraNo.GaldaRel.UI.Plugins
             this.m_ocxArchivedMsgs.Size = new System.Drawing.Size(518, 277);
             this.m_ocxArchivedMsgs.TabIndex = 4;
             this.m_ocxArchivedMsgs.UnreadItemsFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F, System.Drawing.FontStyle.Bold);
-            this.m_ocxArchivedMsgs.ExtendContextMenu += new GalraNo.GaldaRel.UI.ExtendContextMenuEventHandler(this.m_ocxMsgs_ExtendContextMenu);
+            this.m_ocxArchivedMsgs.ExtendContextMenu += new ExtendContextMenuEventHandler(this.m_ocxMsgs_ExtendContextMenu);
             // 
             // m_mnuGridExtensions
             // 

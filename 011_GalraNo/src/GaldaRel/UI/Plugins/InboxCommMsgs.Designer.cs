@@ -38,7 +38,7 @@ namespace GalraNo.GaldaRel.UI.Plugins
             this.m_mnuAddToNewEncounter = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuAddToExistingEncounter = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuAddToEncounter = new System.Windows.Forms.ToolStripMenuItem();
-            this.m_mnuAddToChart = new GalraNo.GaldaRel.UI.Plugins.EMR.ctlEncoulterContextMenu();
+            this.m_mnuAddToChart = new ctlEncoulterContextMenu();
             this.m_mnuMarkAs = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuMarkAsComplete = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuMarkAsIncomplete = new System.Windows.Forms.ToolStripMenuItem();
@@ -79,7 +79,7 @@ namespace GalraNo.GaldaRel.UI.Plugins
             this.m_ocxMsgs.Size = new System.Drawing.Size(518, 277);
             this.m_ocxMsgs.TabIndex = 4;
             this.m_ocxMsgs.UnreadItemsFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F, System.Drawing.FontStyle.Bold);
-            this.m_ocxMsgs.ExtendContextMenu += new GalraNo.GaldaRel.UI.Plugins.ExtendContextMenuEventHandler(this.m_ocxMsgs_ExtendContextMenu);
+            this.m_ocxMsgs.ExtendContextMenu += new ExtendContextMenuEventHandler(this.m_ocxMsgs_ExtendContextMenu);
             // 
             // m_mnuGridExtensions
             // 

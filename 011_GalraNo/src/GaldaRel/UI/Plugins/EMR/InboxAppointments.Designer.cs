@@ -51,7 +51,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
             this.m_mnuAddToNewEncounter = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuAddToExistingEncounter = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuAddToEncounter = new System.Windows.Forms.ToolStripMenuItem();
-            this.m_mnuAddToChart = new GalraNo.GaldaRel.UI.Plugins.EMR.ctlEncoulterContextMenu();
+            this.m_mnuAddToChart = new ctlEncoulterContextMenu();
             this.m_mnuSendTaskTo = new System.Windows.Forms.ToolStripMenuItem();
             this.toolStripSeparator1 = new System.Windows.Forms.ToolStripSeparator();
             this.m_mnuShowReadItems = new System.Windows.Forms.ToolStripMenuItem();

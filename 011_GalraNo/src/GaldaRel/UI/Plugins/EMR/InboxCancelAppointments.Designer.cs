@@ -39,17 +39,17 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
             this.m_mnuAddToNewEncounter = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuAddToExistingEncounter = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuAddToEncounter = new System.Windows.Forms.ToolStripMenuItem();
-            this.m_mnuAddToChart = new GalraNo.GaldaRel.UI.Plugins.EMR.ctlEncoulterContextMenu();
+            this.m_mnuAddToChart = new ctlEncoulterContextMenu();
             this.m_mnuSendTaskTo = new System.Windows.Forms.ToolStripMenuItem();
             this.toolStripSeparator1 = new System.Windows.Forms.ToolStripSeparator();
             this.m_mnuShowReadItems = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuShowRepliedToItems = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuShowCancelledItems = new System.Windows.Forms.ToolStripMenuItem();
             this.m_pnlFormFill = new System.Windows.Forms.Panel();
-            this.m_sDeleteMsgSingle = new GalraNo.Util.Localization.LocalizableString();
-            this.m_sDeleteMsgMulti = new GalraNo.Util.Localization.LocalizableString();
-            this.m_sNoRequestMsg = new GalraNo.Util.Localization.LocalizableString();
-            this.m_sDeleteRestrictedMsg = new GalraNo.Util.Localization.LocalizableString();
+            this.m_sDeleteMsgSingle = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sDeleteMsgMulti = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sNoRequestMsg = new GalraNo.GaldaRel.UI.LocalizableString();
+            this.m_sDeleteRestrictedMsg = new GalraNo.GaldaRel.UI.LocalizableString();
             this.forwardToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             ((System.ComponentModel.ISupportInitialize)(this.m_ocxApptRequestGrid)).BeginInit();
             this.m_Menu.SuspendLayout();
@@ -263,9 +263,9 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
         private System.Windows.Forms.ToolStripMenuItem m_mnuAddToNewEncounter;
         private System.Windows.Forms.ToolStripMenuItem m_mnuSendTaskTo;
         private System.Windows.Forms.ToolStripMenuItem m_mnuDelete;
-        private GalraNo.Util.Localization.LocalizableString m_sDeleteMsgSingle;
-        private GalraNo.Util.Localization.LocalizableString m_sDeleteMsgMulti;
-        private GalraNo.Util.Localization.LocalizableString m_sNoRequestMsg;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteMsgSingle;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteMsgMulti;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sNoRequestMsg;
         private System.Windows.Forms.ToolStripMenuItem m_mnuGoToChart;
         private System.Windows.Forms.ToolStripSeparator toolStripSeparator1;
         private System.Windows.Forms.ToolStripMenuItem m_mnuShowReadItems;
@@ -274,7 +274,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
         private System.Windows.Forms.ToolStripMenuItem m_mnuAddToEncounter;
         private System.Windows.Forms.ToolStripMenuItem m_mnuShowCancelledItems;
         private System.Windows.Forms.ToolStripMenuItem forwardToolStripMenuItem;
-        private GalraNo.Util.Localization.LocalizableString m_sDeleteRestrictedMsg;
+        private GalraNo.GaldaRel.UI.LocalizableString m_sDeleteRestrictedMsg;
 
     }
 }

@@ -12,7 +12,7 @@ using GalraNo.Core.Configuration;
 
 namespace GalraNo.GaldaRel.UI.Plugins.EMR
 {
-    internal partial class InboxCancelAppointments : InboxPluginBase, IServiceConsumer
+    internal partial class InboxCancelAppointments : InboxPluginBase, IServiceConsumer, IServiceProvider
     {
         #region Members
         private bool m_AutoRefreshEnabled;

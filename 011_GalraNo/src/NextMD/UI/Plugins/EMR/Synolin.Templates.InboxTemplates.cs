@@ -43,7 +43,7 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
             }
         }
 
-        void ctlEmrWorkFlowGenericGrid1_OnForwardItem(GalraNo.Data.Model.NGWebObject item)
+        void ctlEmrWorkFlowGenericGrid1_OnForwardItem(NGWebObject item)
         {
             try
             {
@@ -88,7 +88,7 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
             }
         }
 
-        void ctlEmrWorkFlowGenericGrid1_OnSendTask(GalraNo.Data.Model.NGWebObject ditem)
+        void ctlEmrWorkFlowGenericGrid1_OnSendTask(NGWebObject ditem)
         {
             try
             {
@@ -234,7 +234,7 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
             }
         }
 
-        private void ctlEmrWorkFlowGenericGrid1_OnItemSelected(GalraNo.Data.Model.NGWebObject item)
+        private void ctlEmrWorkFlowGenericGrid1_OnItemSelected(NGWebObject item)
         {
             // if we are "DesignTime" just quit
             if (this.DesignMode) return;

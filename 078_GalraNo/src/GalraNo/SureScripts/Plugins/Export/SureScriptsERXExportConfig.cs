@@ -130,7 +130,7 @@ namespace GalraNo.SureScripts.Plugins.Export
 
                 // All values are written in one transactional block; if any SaveValue throws
                 // before Complete, the block is left without completing.
-                using (GalraNo.NextMD.Data.TransactionalBlock tbl = new GalraNo.NextMD.Data.TransactionalBlock(cdb))
+                using (TransactionalBlock tbl = new TransactionalBlock(cdb))
                 {
                     SaveValue(ref cdb, "SS_PORTAL_ID", this.msPortalID);
 

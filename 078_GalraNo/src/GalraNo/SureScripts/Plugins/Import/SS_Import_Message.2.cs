@@ -840,7 +840,7 @@ namespace GalraNo.SureScripts.Plugins.Import
 
                             if (sdtMessage.Count > 0)
                             {
-                                dr = sdtMessage[0].InnerDataRow;
+                                dr = sdtMessage[0].DataRow;
                                 bRet = true;
                             }
                         }
@@ -891,7 +891,7 @@ namespace GalraNo.SureScripts.Plugins.Import
 
                             if (sdtMessage.Count > 0)
                             {
-                                dr = sdtMessage[0].InnerDataRow;
+                                dr = sdtMessage[0].DataRow;
                                 bRet = true;
                             }
                         }

@@ -45,7 +45,7 @@ namespace GalraNo.SureScripts.Plugins.Import
         public SureScriptsERXImportConfig() {}
 
         public SureScriptsERXImportConfig(OdbcDataSource dsn, string instanceName)
-            : base(dsn, Properties.Resources.NameRetailImport, instanceName, false)
+            : base(dsn, SureScriptsERX.Properties.Resources.NameRetailImport, instanceName, false)
         {
             // A read failure is logged and handled here rather than thrown. Construction still
             // succeeds, and any settings not yet read keep their field defaults.
@@ -512,11 +512,11 @@ namespace GalraNo.SureScripts.Plugins.Import
             // The update runs first, and the insert runs only when no row matched. This gives one
             // row per config_id without needing a separate existence check. A null value is saved
             // as an empty string.
-            int nOut = cdb.ExecuteNonQuery(SQLUpdate, new SmartParam("@configid", ConfigID),
-                                         new SmartParam("@configvalue", ConfigValue.Trim()));
+            int nOut = cdb.ExecuteNonQuery(SQLUpdate, new GalraNo.Data.SmartParam("@configid", ConfigID),
+                                         new GalraNo.Data.SmartParam("@configvalue", ConfigValue.Trim()));
             if (nOut == 0)
-                cdb.ExecuteNonQuery(SQLInsert, new SmartParam("@configid", ConfigID),
-                                         new SmartParam("@configvalue", ConfigValue.Trim()));
+                cdb.ExecuteNonQuery(SQLInsert, new GalraNo.Data.SmartParam("@configid", ConfigID),
+                                         new GalraNo.Data.SmartParam("@configvalue", ConfigValue.Trim()));
         }
 
         /// <summary>

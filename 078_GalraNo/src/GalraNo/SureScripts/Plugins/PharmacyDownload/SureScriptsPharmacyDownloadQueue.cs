@@ -682,7 +682,7 @@ namespace GalraNo.SureScripts.Plugins.PharmacyDownload
 
 							adapter.ExecuteStoredProcedure("ng_erx_add_pharmacy", agParameters.ToArray());
 
-							PharmacyLog.LogInfo(String.Format("adding new pharmacy {0} ({1}) to {2} ({3})", row["name"].GetString(), poPharmHandle.Value.GetString(), row["name"].GetString(), row["ncpdp_id"].GetString()));
+							PharmacyLog.LogInfo(String.Format("adding new pharmacy {0} ({1}) to {2} ({3})", row["name"].GetString(), new SmartValue(poPharmHandle.Value).GetString(), row["name"].GetString(), row["ncpdp_id"].GetString()));
 							FireTransCompleteEvent("Transaction Complete", enumQueueProcessorMessageType.TransComplete, 0, true, "Pharmacy Data");
 						}
 					}

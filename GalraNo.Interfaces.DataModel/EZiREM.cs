@@ -1,0 +1,28 @@
+using GalraNo.Core.Xml;
+
+
+namespace GalraNo.Interfaces.Common
+{
+    /// <summary>
+    /// An iREM message (the engine's internal message) for an agent: an XML document under the iREM root; in the
+    /// namespace its callers name it by (GalraNo.Interfaces.Common), beside AgentInfo it is built for;
+    /// filled node by node.
+    /// </summary>
+    public class EZiREM : EZDom
+    {
+        public EZiREM(AgentInfo agentInfo)
+        {
+            AgentInfo = agentInfo;
+            LoadXml("<iREM/>");
+        }
+
+        public AgentInfo AgentInfo { get; private set; }
+
+        /// <summary>Validates the message against the schemas loaded into it (the iREM schema is not in the repository).</summary>
+        public void Validate()
+        {
+            if (Schemas.Count > 0)
+                Validate((System.Xml.Schema.ValidationEventHandler)null);
+        }
+    }
+}

@@ -1,0 +1,69 @@
+using System;
+using GalraNo.Data;
+using GalraNo.Interfaces.Common;
+
+namespace GalraNo.Interfaces.DataModel
+{
+    /// <summary>One message waiting in the interface queue (intrf_queue) for the agent it names.</summary>
+    public class QueueEntry : RowCommon
+    {
+        public QueueEntry(SmartRow row, AgentInfo agentInfo)
+            : base(agentInfo, row)
+        {
+        }
+
+        public Guid QueueID { get { return innerDR["queue_id"].GetSysGuid(); } }
+        public string EnterpriseID { get { return innerDR["enterprise_id"].GetString(); } set { SetProperty(innerDR, "enterprise_id", value); } }
+        public string PracticeID { get { return innerDR["practice_id"].GetString(); } set { SetProperty(innerDR, "practice_id", value); } }
+        public Guid PersonID { get { return innerDR["person_id"].GetSysGuid(); } set { SetProperty(innerDR, "person_id", value); } }
+        public string LastName { get { return innerDR["last_name"].GetString(); } set { SetProperty(innerDR, "last_name", value); } }
+        public string FirstName { get { return innerDR["first_name"].GetString(); } set { SetProperty(innerDR, "first_name", value); } }
+        public string DateOfBirth { get { return innerDR["date_of_birth"].GetString(); } set { SetProperty(innerDR, "date_of_birth", value); } }
+        public string SSN_ID { get { return innerDR["ssn"].GetString(); } set { SetProperty(innerDR, "ssn", value); } }
+        public string ExternalPersonID { get { return innerDR["external_person_id"].GetString(); } set { SetProperty(innerDR, "external_person_id", value); } }
+        public Guid ProviderID { get { return innerDR["provider_id"].GetSysGuid(); } set { SetProperty(innerDR, "provider_id", value); } }
+        public Guid LocationID { get { return innerDR["location_id"].GetSysGuid(); } set { SetProperty(innerDR, "location_id", value); } }
+        public DateTime EncounterDate { get { return innerDR["encounter_date"].GetDateTime(); } set { SetProperty(innerDR, "encounter_date", value); } }
+        public string Comments { get { return innerDR["comments"].GetString(); } set { SetProperty(innerDR, "comments", value); } }
+        public string AgentName { get { return innerDR["agent_name"].GetString(); } set { SetProperty(innerDR, "agent_name", value); } }
+        public string AgentType { get { return innerDR["agent_type"].GetString(); } set { SetProperty(innerDR, "agent_type", value); } }
+        public string Type { get { return innerDR["type"].GetString(); } set { SetProperty(innerDR, "type", value); } }
+        public string State { get { return innerDR["state"].GetString(); } set { SetProperty(innerDR, "state", value); } }
+        public string InternalMsg { get { return innerDR["internal_msg"].GetString(); } set { SetProperty(innerDR, "internal_msg", value); } }
+    }
+
+    /// <summary>New entries of the interface queue, written to intrf_queue by Commit.</summary>
+    public class QueueEntryCollection : CollectionBase<QueueEntry>
+    {
+        private readonly SmartDataTable queueDT;
+
+        public QueueEntryCollection(AgentInfo agentInfo)
+            : base(agentInfo)
+        {
+            using (DatabaseClient db = agentInfo.CreateDBClient())
+            {
+                queueDT = new SmartDataTable("SELECT * FROM intrf_queue WHERE 1=2", db, false);
+            }
+        }
+
+        /// <summary>A new entry with its own queue id, not yet in the collection.</summary>
+        public override QueueEntry New()
+        {
+            SmartRow row = queueDT.NewRow();
+            row["queue_id"] = new SmartValue(Guid.NewGuid());
+            return new QueueEntry(row, agentInfo);
+        }
+
+        public override void AddToCollection(QueueEntry entry)
+        {
+            queueDT.Add(entry.InnerRow);
+            Add(entry);
+        }
+
+        protected override void Update(DatabaseClient db)
+        {
+            queueDT.DatabaseClient = db;
+            queueDT.Update();
+        }
+    }
+}

@@ -1,0 +1,159 @@
+using System;
+using System.Data;
+using GalraNo.Data;
+using GalraNo.NextMD.Data;
+
+namespace GalraNo.GaldaRel.Attributes
+{
+    /// <summary>Marks a property whose value is stored in a column of at most Length characters.</summary>
+    [AttributeUsage(AttributeTargets.Property | AttributeTargets.Field)]
+    public sealed class MaxLengthAttribute : Attribute
+    {
+        public MaxLengthAttribute(int length)
+        {
+            Length = length;
+        }
+
+        public int Length { get; private set; }
+    }
+
+    /// <summary>Marks a property whose column takes no null.</summary>
+    [AttributeUsage(AttributeTargets.Property | AttributeTargets.Field)]
+    public sealed class ValueRequiredAttribute : Attribute
+    {
+    }
+}
+
+namespace GalraNo.GaldaRel.Appointments
+{
+    /// <summary>The status of an appointment request, stored as its number; the values are the positions
+    /// of their names in the status text lists of the requests.</summary>
+    public enum AppointmentStatuses
+    {
+        None = 0,
+        Pending = 1,
+        Booked = 2,
+        Canceled = 3,
+        AwaitingPracticeAction = 4,
+        AwaitingPatientAction = 5
+    }
+
+    /// <summary>The priority of an appointment request, stored as its number (0 where none is set).</summary>
+    public enum AppointmentPriorities
+    {
+        None = 0,
+        Low = 1,
+        Normal = 2,
+        High = 3
+    }
+}
+
+namespace GalraNo.GaldaRel.Communications
+{
+    using GalraNo.GaldaRel.Contracts;
+
+    /// <summary>A node of a practice's routing tree for one kind of message (a row of nx_routing_rule).</summary>
+    [Serializable]
+    public class GaldaRelRoutingTreeNode : GaldaRelRoutingNode
+    {
+        public GaldaRelRoutingTreeNode()
+        { }
+
+        public GaldaRelRoutingTreeNode(IDataReader reader)
+            : base(reader)
+        { }
+    }
+
+    /// <summary>The routing tree of a practice for one message category: its nodes, not deleted.</summary>
+    [Serializable]
+    public class GaldaRelRoutingTree : NGWebArrayList<GaldaRelRoutingTreeNode>
+    {
+        private const string SQL_SELECT = "SELECT * FROM nx_routing_rule WHERE nx_practice_id = @nx_practice_id AND message_category = @message_category AND delete_ind = 'N'";
+
+        public GaldaRelRoutingTree()
+        { }
+
+        public GaldaRelRoutingTree(ClientDatabaseConnection cdb, string nxPracticeId, MessageCategories category)
+            : base(cdb, SQL_SELECT, new SmartParam("@nx_practice_id", nxPracticeId), new SmartParam("@message_category", (int)category))
+        { }
+    }
+
+    /// <summary>An online identity of a practice (an online profile, row of nx_online_profile) that messages of a category are sent to.</summary>
+    [Serializable]
+    public class OnlineIdentity : GaldaRelRoutingNode
+    {
+        public OnlineIdentity()
+        { }
+
+        public OnlineIdentity(IDataReader reader)
+            : base(reader)
+        { }
+    }
+
+    /// <summary>The online identities of a practice for one message category, not deleted.</summary>
+    [Serializable]
+    public class OnlineIdentitiesCollection : NGWebArrayList<OnlineIdentity>
+    {
+        private const string SQL_SELECT = "SELECT * FROM nx_online_profile WHERE nx_practice_id = @nx_practice_id AND message_category = @message_category AND delete_ind = 'N'";
+
+        public OnlineIdentitiesCollection()
+        { }
+
+        public OnlineIdentitiesCollection(ClientDatabaseConnection cdb, MessageCategories category, string nxPracticeId)
+            : base(cdb, SQL_SELECT, new SmartParam("@nx_practice_id", nxPracticeId), new SmartParam("@message_category", (int)category))
+        { }
+    }
+}
+
+namespace GalraNo.GaldaRel.Practice
+{
+    /// <summary>A person of the EHR (table person), as the portal reads it by its id.</summary>
+    [Serializable]
+    public class EmrPerson : NGWebObject
+    {
+        public EmrPerson()
+        {
+            LastName = FirstName = MiddleName = PersonNumber = string.Empty;
+        }
+
+        public EmrPerson(IDataReader reader)
+            : base(reader)
+        { }
+
+        public string LastName { get; set; }
+
+        public string FirstName { get; set; }
+
+        public string MiddleName { get; set; }
+
+        public string PersonNumber { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "PERSON_ID": Id = val; return true;
+                case "LAST_NAME": LastName = val; return true;
+                case "FIRST_NAME": FirstName = val; return true;
+                case "MIDDLE_NAME": MiddleName = val; return true;
+                case "PERSON_NBR": PersonNumber = val.Trim(); return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+    }
+
+    /// <summary>The EHR persons of an id (none or one).</summary>
+    [Serializable]
+    public class EmrPersonCollection : NGWebArrayList<EmrPerson>
+    {
+        private const string SQL_SELECT = "SELECT person_id, last_name, first_name, middle_name, person_nbr FROM person WHERE person_id = @person_id";
+
+        public EmrPersonCollection()
+        { }
+
+        public EmrPersonCollection(ClientDatabaseConnection cdb, string personId)
+            : base(cdb, SQL_SELECT, new SmartParam("@person_id", personId))
+        { }
+    }
+}

@@ -1,0 +1,67 @@
+-- 126 (holding-tank migration): the legacy holding tank, its backup, and the interface queue the rows move to.
+CREATE TABLE IF NOT EXISTS doc_holding_tank (
+    id                   uuid PRIMARY KEY,
+    enterprise_id        varchar(5),
+    practice_id          varchar(4),
+    person_id            uuid,
+    provider_id          uuid,
+    location_id          uuid,
+    external_system_id   integer,
+    external_document_id varchar(60),
+    external_patient_id  varchar(60),
+    encounter_date       timestamp,
+    document_description varchar(255),
+    file_format          varchar(10),
+    document_data        bytea,
+    custom_data          text,
+    todo_category_name   varchar(100),
+    todo_subject         varchar(255),
+    view_category_name   varchar(100),
+    last_name            varchar(60),
+    first_name           varchar(60),
+    middle_name          varchar(60),
+    dob                  varchar(8),
+    sex                  char(1),
+    ssn                  varchar(9),
+    address_line_1       varchar(55),
+    address_line_2       varchar(55),
+    city                 varchar(35),
+    state                varchar(3),
+    zip                  varchar(9),
+    error_desc           varchar(255),
+    created_by           integer,
+    modified_by          integer,
+    create_timestamp     timestamp DEFAULT now()
+);
+
+-- The rows migrated, kept with their holding-tank id.
+CREATE TABLE IF NOT EXISTS doc_holding_tank_bk (LIKE doc_holding_tank INCLUDING DEFAULTS INCLUDING CONSTRAINTS INCLUDING INDEXES);
+
+-- The interface queue: one message (internal_msg, an iREM document) for the agent it names.
+CREATE TABLE IF NOT EXISTS intrf_queue (
+    queue_id           uuid PRIMARY KEY,
+    enterprise_id      varchar(5),
+    practice_id        varchar(4),
+    person_id          uuid,
+    enc_id             uuid,
+    clinical_id        uuid,
+    order_num          varchar(36),
+    last_name          varchar(60),
+    first_name         varchar(60),
+    date_of_birth      varchar(8),
+    ssn                varchar(9),
+    external_person_id varchar(60),
+    provider_id        uuid,
+    location_id        uuid,
+    encounter_date     timestamp,
+    comments           varchar(255),
+    agent_name         varchar(100),
+    agent_type         varchar(100),
+    type               varchar(60),
+    state              varchar(30),
+    internal_msg       text,
+    created_by         integer,
+    modified_by        integer,
+    create_timestamp   timestamp DEFAULT now(),
+    modify_timestamp   timestamp DEFAULT now()
+);

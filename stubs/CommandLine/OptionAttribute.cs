@@ -1,0 +1,33 @@
+// Stand-in for CommandLine.OptionAttribute of Command Line Parser Library 1.9 (only what the installer uses).
+using System;
+
+namespace CommandLine
+{
+    /// <summary>Marks a property as a switch: --LongName=value, --LongName value or -c value.</summary>
+    [AttributeUsage(AttributeTargets.Property, AllowMultiple = false, Inherited = true)]
+    public sealed class OptionAttribute : Attribute
+    {
+        public OptionAttribute(string longName)
+        {
+            LongName = longName;
+        }
+
+        public OptionAttribute(char shortName, string longName)
+            : this(longName)
+        {
+            ShortName = shortName;
+        }
+
+        public string LongName { get; private set; }
+
+        public char? ShortName { get; private set; }
+
+        /// <summary>Parsing fails when a required switch is missing.</summary>
+        public bool Required { get; set; }
+
+        /// <summary>Value given to the property before the arguments are read.</summary>
+        public object DefaultValue { get; set; }
+
+        public string HelpText { get; set; }
+    }
+}

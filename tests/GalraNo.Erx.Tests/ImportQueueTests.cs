@@ -1,0 +1,190 @@
+using System;
+using System.Data;
+using System.Diagnostics;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading;
+using GalraNo.Core;
+using GalraNo.Data;
+using GalraNo.Erx;
+using GalraNo.Erx.Data;
+using GalraNo.GaldaRel.QueueProcessorService;
+using Xunit;
+
+namespace GalraNo.Erx.Tests
+{
+    /// <summary>The message network's stand-in (stubs/SureScripts.WebService) served on 127.0.0.1 by stubs/AspNetHost.</summary>
+    public sealed class NetworkServer : IDisposable
+    {
+        private readonly Process m_Process;
+
+        public NetworkServer()
+        {
+            string here = AppDomain.CurrentDomain.BaseDirectory;
+            string repo = Path.GetFullPath(Path.Combine(here, "..", "..", "..", "..", ".."));
+            string root = Path.Combine(repo, "stubs", "SureScripts.WebService");
+            var probe = new TcpListener(IPAddress.Loopback, 0);
+            probe.Start();
+            int port = ((IPEndPoint)probe.LocalEndpoint).Port;
+            probe.Stop();
+            Url = "http://127.0.0.1:" + port + "/SureScriptsWebServicev4.asmx";
+
+            var start = new ProcessStartInfo("mono", string.Format("\"{0}\" --address 127.0.0.1 --port {1} --root \"{2}\"", Path.Combine(here, "AspNetHost.exe"), port, root))
+            {
+                UseShellExecute = false,
+                RedirectStandardOutput = true,
+                RedirectStandardError = true
+            };
+            m_Process = Process.Start(start);
+            var said = new System.Text.StringBuilder();
+            m_Process.OutputDataReceived += (s, e) => { lock (said) said.AppendLine(e.Data); };
+            m_Process.ErrorDataReceived += (s, e) => { lock (said) said.AppendLine(e.Data); };
+            m_Process.BeginOutputReadLine();
+            m_Process.BeginErrorReadLine();
+            for (int i = 0; i < 100; i++)
+            {
+                try
+                {
+                    using (new TcpClient("127.0.0.1", port))
+                        return;
+                }
+                catch (SocketException)
+                {
+                    Thread.Sleep(200);
+                }
+            }
+            lock (said)
+                throw new InvalidOperationException("The network stand-in did not start on " + Url + ": " + said);
+        }
+
+        public string Url { get; private set; }
+
+        public void Dispose()
+        {
+            try { m_Process.Kill(); } catch (InvalidOperationException) { }
+            m_Process.Dispose();
+        }
+    }
+
+    /// <summary>
+    /// 078's import queue processor as the queue-processor service (153) runs it: the plug-in named in
+    /// QueueProcessor.Plugins.txt beside the program, the data source of its configuration file, the
+    /// e-prescribing settings of surescripts_config, and one poll that downloads the site's messages.
+    /// </summary>
+    public class ImportQueueTests : IClassFixture<NetworkServer>, IDisposable
+    {
+        private const string Dsn = "Interface58UD2";
+        private const string User = "testuser";
+        private const string Password = "<password>";
+        private const string Site = "ERXTST-SITE";
+        private const string Pharmacy = "ERXTST-PHARMACY";
+        private const string Spi = "1234567890123";
+        private const string NewRxID = "0B8E8C1A2D3F4A5B9C6D7E8F90A1B2C3";
+        private const string VerifyID = "5C7D9E1F2A3B4C5D6E7F8091A2B3C4D5";
+        private static readonly string Folder = AppDomain.CurrentDomain.BaseDirectory;
+
+        private readonly NetworkServer m_Server;
+
+        public ImportQueueTests(NetworkServer server)
+        {
+            m_Server = server;
+            Clean();
+            File.WriteAllText(Path.Combine(Folder, "QueueProcessor.Plugins.txt"), "GalraNo.SureScripts.Plugins.Import.dll");
+            File.WriteAllText(Path.Combine(Folder, "GaldaRelServices.dat"),
+                "<config><dsns><dsn name=\"" + Dsn + "\" uid=\"" + User + "\" pwd=\"" + System.Security.SecurityElement.Escape(Password) + "\" is_production=\"true\" /></dsns></config>");
+            Exec("INSERT INTO nextmd_db_version (version_number) VALUES ('5.8.0.51')");
+            Config("SITE_ID", Site);
+            Config("SS_MSG_IMPORT_URL", m_Server.Url);
+            Config("ENABLE_IMPORT", "True");
+        }
+
+        public void Dispose()
+        {
+            Clean();
+            File.Delete(Path.Combine(Folder, "GaldaRelServices.dat"));
+            File.Delete(Path.Combine(Folder, "QueueProcessor.Plugins.txt"));
+        }
+
+        private static DatabaseClient Db()
+        {
+            return new DatabaseClient(new InstanceMgr("GalraNo.Erx.Tests"), Dsn, User, Password);
+        }
+
+        private static void Exec(string sql, params SmartParam[] parms)
+        {
+            using (var db = Db())
+                db.ExecuteNonQuery(sql, parms);
+        }
+
+        private static string Value(string sql, params SmartParam[] parms)
+        {
+            using (var db = Db())
+                return Convert.ToString(db.ExecuteSmartValue(sql, parms).Value);
+        }
+
+        private static void Config(string id, string value)
+        {
+            Exec("INSERT INTO surescripts_config (config_id, config_value) VALUES (@id, @value)", new SmartParam("@id", id), new SmartParam("@value", value));
+        }
+
+        private static void Clean()
+        {
+            Exec("DELETE FROM nextmd_db_version WHERE version_number = '5.8.0.51'");
+            Exec("DELETE FROM surescripts_config WHERE config_id IN ('SITE_ID', 'SS_MSG_IMPORT_URL', 'ENABLE_IMPORT')");
+            Exec("DELETE FROM erx_message_history WHERE message_id IN (@a, @b)", new SmartParam("@a", Utility.ToGuid(NewRxID)), new SmartParam("@b", Utility.ToGuid(VerifyID)));
+            Exec("DELETE FROM surescripts_msg_import WHERE message_id = @a", new SmartParam("@a", VerifyID));
+        }
+
+        // A message the pharmacy's system sends to the practice over the network.
+        private void Send(string messageID, string type, string xml)
+        {
+            var data = new DataSet();
+            DataTable t = data.Tables.Add("messages");
+            t.Columns.Add("message_id");
+            t.Columns.Add("message_type");
+            t.Columns.Add("message_text");
+            t.Rows.Add(messageID, type, xml);
+            using (var ws = new SureScriptsERX.SureScripts.SureScriptsWebServicev4 { Url = m_Server.Url })
+                Assert.Equal(1, ws.UploadData(Pharmacy, ref data));
+        }
+
+        private int Pending()
+        {
+            var data = new DataSet();
+            using (var ws = new SureScriptsERX.SureScripts.SureScriptsWebServicev4 { Url = m_Server.Url })
+                ws.DownloadData(Site, ref data);
+            return data.Tables[0].Rows.Count;
+        }
+
+        [Fact]
+        public void PollImportsThePharmacysVerifyOfANewRxOntoItsHistoryAndAnswersTheNetwork()
+        {
+            using (var db = new GalraNo.NextMD.Data.ClientDatabaseConnection(new GalraNo.GaldaRel.Data.OdbcDataSource(Dsn, User, Password)))
+            {
+                string newRx = "<Message version=\"010\"><Header><To>mailto:7654321.ncpdp@surescripts.com</To><From>mailto:" + Spi + ".spi@surescripts.com</From>" +
+                    "<MessageID>" + NewRxID + "</MessageID></Header><Body><NewRx/></Body></Message>";
+                Assert.True(Utility.AddToHistoryTable(Enrollment.enumEnrollmentType.Message, newRx, NewRxID, "1", "", "", "", "", "", "", -1, false, db));
+            }
+            var verify = new CommunicationMessage { MessageType = enumMessageType.RxVerification, Code = "010" };
+            verify.Header.To = "mailto:" + Spi + ".spi@surescripts.com";
+            verify.Header.From = "mailto:7654321.ncpdp@surescripts.com";
+            verify.Header.MessageID = VerifyID;
+            verify.Header.RelatesToMessageID = NewRxID;
+            string xml = new CommunicationMessageWriter(enumMessageSchema.newrx010).WriteXML(verify);
+            Send(VerifyID, "Verify", xml);
+
+            var dsnX = new GalraNo.GaldaRel.Data.OdbcDataSource(Dsn, User, Password);
+            var cfgX = new GalraNo.SureScripts.Plugins.Import.SureScriptsERXImportConfig(dsnX, Environment.MachineName);
+            Console.WriteLine("cfg {0} {1} {2}", cfgX.Enabled, cfgX.ImportUrl, cfgX.SiteID);
+            var mX = new GalraNo.SureScripts.Plugins.Import.SS_Import_Message(dsnX, cfgX, null, new GalraNo.SureScripts.Plugins.ProcessorLog());
+            Console.WriteLine("DL {0} pending {1}", mX.DownloadData(), Pending());
+            Console.WriteLine("Parse {0}", mX.ParseMessage(xml));
+            //DBG
+
+            Assert.Equal(xml, Value("SELECT message FROM surescripts_msg_import WHERE message_id = @id", new SmartParam("@id", VerifyID)));
+            Assert.Equal("Verified", Value("SELECT response_type FROM erx_message_history WHERE message_id = @id", new SmartParam("@id", Utility.ToGuid(NewRxID))));
+            Assert.Equal(0, Pending());
+        }
+    }
+}
