@@ -229,6 +229,11 @@ namespace GalraNo.NextMD.Core
             return ConvertByteArrayToString(DecompressByteArray(data));
         }
 
+        public static byte[] ConvertStringToByteArray(string data)
+        {
+            return data == null ? new byte[0] : Encoding.UTF8.GetBytes(data);
+        }
+
         public static string ConvertByteArrayToString(byte[] data)
         {
             return data == null ? string.Empty : Encoding.UTF8.GetString(data);

@@ -148,7 +148,7 @@ namespace GalraNo.GaldaRel.Contracts
 
     public enum GaldaRelAppointmentRequestType { None, NonRealTime, Realtime }
 
-    public enum MessageCategories { None, Appointment, ApptCancellation, PatientInitiatedEnrollment }
+    public enum MessageCategories { None, Appointment, ApptCancellation, PatientInitiatedEnrollment, OnlineMessage }
 
     public enum NGPreferenceTypes { None, AppointmentRequest }
 

@@ -35,7 +35,9 @@ namespace GalraNo.GaldaRel.Appointments
         Booked = 2,
         Canceled = 3,
         AwaitingPracticeAction = 4,
-        AwaitingPatientAction = 5
+        AwaitingPatientAction = 5,
+        /// <summary>An imported evaluation request waiting to be scheduled.</summary>
+        Standby = 6
     }
 
     /// <summary>The priority of an appointment request, stored as its number (0 where none is set).</summary>
@@ -44,6 +46,7 @@ namespace GalraNo.GaldaRel.Appointments
         None = 0,
         Low = 1,
         Normal = 2,
+        Standard = Normal,
         High = 3
     }
 }

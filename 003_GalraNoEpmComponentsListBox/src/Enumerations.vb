@@ -14,6 +14,8 @@ Public Enum AlignConstants
     cmLeftTop = Left
     ' Another version's name (166 SystemSetup).
     LeftTop = Left
+    ' Another version's style (100 EligibilityReferral), no counterpart here.
+    Flat = 9601
 End Enum
 
 ''' <summary>
@@ -218,4 +220,11 @@ End Enum
 Public Enum DataType
     ckDataTypeText = 0
     ckDataTypeInteger = 1
+End Enum
+
+''' <summary>
+''' Another version's column styles (100 EligibilityReferral): a plain text column.
+''' </summary>
+Public Enum NGEPMCLBSTYLE
+    ngeStyleLetter = ColumnStylesEx.colStyleNone
 End Enum

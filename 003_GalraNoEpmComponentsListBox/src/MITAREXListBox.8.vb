@@ -82,6 +82,8 @@ Partial Public Class MITAREXListBox
 		None = 2
 		' Another version's name (035 AlertBox).
 		cmChar = OneCharacter
+		' Another version's mode (100 EligibilityReferral), no counterpart here.
+		mmCharModeANum = 9601
 	End Enum
 
 

@@ -6,6 +6,31 @@
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("MITAREXBatchInfo_NET.MITAREXBatchInfo")> _
 Public Class MITAREXBatchInfo
+    ' Element positions and a code 100 EligibilityReferral reads the segments by: NM103 last name
+    ' (the payer's or provider's name), NM104 first, NM105 middle, NM109 the id; TRN02 the trace
+    ' number; III01 "ZZ", a mutually defined code list.
+    Public Enum eSeg2100A
+        ngPayer = 3
+    End Enum
+    Public Enum eSeg2100B
+        ngProvider = 3
+        ngTaxId = 9
+    End Enum
+    Public Enum eSeg2100C
+        ngLastName = 3
+        ngFirstName = 4
+        ngMiddleName = 5
+        ngIDCode = 9
+    End Enum
+    Public Enum eSeg2100C_TRN
+        ngSubcriberTrace = 2
+    End Enum
+    Public Enum eSeg2010E
+        ngLastName = 3
+        ngFirstName = 4
+    End Enum
+    Public Const ngMutuallyDefined As String = "ZZ"
+
     ' DEMOGRAPHIC Information
     Private msPersonID As String ' PtKey
     Private msPersonNumber As String

@@ -524,6 +524,8 @@ Partial Public Class MITAREXComboEx
         SimpleCombo = 1
         DropDownList = 2
         MRUDropDownCombo = 3
+        ' Another version's name (100 EligibilityReferral): a list the user picks from without typing.
+        ComboList = DropDownList
     End Enum
 
 

@@ -106,6 +106,8 @@ Public Class MITAREXPanel
 
     Public Enum BevelSettings
         NoneBevel = 0
+        ' Another version's name (100 EligibilityReferral, 229 ReportsFilter).
+        None = NoneBevel
     End Enum
 
     <ComponentModel.Browsable(False)> _

@@ -124,16 +124,48 @@ Partial Public Class MITAREXManagedCare
 
                 Case "Validate Buckets"
                     ' The payer and patient portions must add up to the charge amount.
-                    If Charge.COB1Amount + Charge.COB2Amount + Charge.COB3Amount + Charge.PatientAmount <> CDec(IIf(Len(Charge.Amount & "") = 0, 0, Charge.Amount)) Then
+                    If Charge.COB1Amount + Charge.COB2Amount + Charge.COB3Amount + Charge.PatientAmount <> McAmount(Charge.Amount) Then
                         AddError(0, "The charge's payer and patient portions do not add up to its amount.", 0)
                         Return 0
                     End If
                     Return -1
 
-                Case "Insert Charge", "Update Charge"
-                    ' Writes the managed-care results (amount and its portions) to the charge row.
+                Case "Insert Charge"
+                    ' A new charge: its row, with the managed-care results (amount and portions).
+                    Dim asICD9(3) As String
+                    Dim iDiag As Integer = 0
+                    If Not Charge.Diagnoses Is Nothing Then
+                        For Each oDiag As MITAREXDiagnosis In Charge.Diagnoses
+                            If iDiag > 3 Then Exit For
+                            asICD9(iDiag) = oDiag.ICD9
+                            iDiag += 1
+                        Next
+                    End If
+                    Dim bEncounter As Boolean = TypeOf Charge.Parent Is MITAREXEncounter
+                    McExec("INSERT INTO charges (charge_id, enterprise_id, practice_id, person_id, source_id, source_type, location_id, service_item_lib_id, service_item_id, cpt4_code_id, " &
+                           "place_of_service, rendering_id, begin_date_of_service, end_date_of_service, quantity, unit_price, amt, cob1_amt, cob2_amt, cob3_amt, pat_amt, " &
+                           "icd9cm_code_id, icd9cm_code_id_2, icd9cm_code_id_3, icd9cm_code_id_4, seq_nbr, emr_uniq_id, narrative, transfer_nonpar_bal_ind) VALUES " &
+                           "(@charge_id, @enterprise_id, @practice_id, @person_id, @source_id, @source_type, @location_id, @sim_lib_id, @sim, @cpt4, @pos, @rendering_id, @begin_dos, @end_dos, " &
+                           "@quantity, @unit_price, @amt, @cob1, @cob2, @cob3, @pat, @icd1, @icd2, @icd3, @icd4, @seq_nbr, @emr_uniq_id, @narrative, @tnpb)",
+                           New SmartParam("@charge_id", New Guid(Charge.Id)), New SmartParam("@enterprise_id", Charge.EnterpriseID & ""),
+                           New SmartParam("@practice_id", Charge.PracticeID), New SmartParam("@person_id", McGuid(If(bEncounter, Charge.Parent.PersonID, Nothing))),
+                           New SmartParam("@source_id", McGuid(If(bEncounter, Charge.Parent.EncounterID, Charge.Parent.Id))), New SmartParam("@source_type", msSourceType & ""),
+                           New SmartParam("@location_id", McGuid(Charge.LocationID)), New SmartParam("@sim_lib_id", McGuid(Charge.SIMLibraryID)),
+                           New SmartParam("@sim", Charge.SIM & ""), New SmartParam("@cpt4", Charge.CPT4 & ""), New SmartParam("@pos", Charge.PlaceOfServiceCode & ""),
+                           New SmartParam("@rendering_id", McGuid(Charge.RenderingID)), New SmartParam("@begin_dos", McDate(Charge.BeginServiceDate)),
+                           New SmartParam("@end_dos", McDate(Charge.EndServiceDate)), New SmartParam("@quantity", McAmount(Charge.Quantity)),
+                           New SmartParam("@unit_price", McAmount(Charge.UnitPrice)), New SmartParam("@amt", McAmount(Charge.Amount)),
+                           New SmartParam("@cob1", Charge.COB1Amount), New SmartParam("@cob2", Charge.COB2Amount), New SmartParam("@cob3", Charge.COB3Amount),
+                           New SmartParam("@pat", Charge.PatientAmount), New SmartParam("@icd1", asICD9(0) & ""), New SmartParam("@icd2", asICD9(1) & ""),
+                           New SmartParam("@icd3", asICD9(2) & ""), New SmartParam("@icd4", asICD9(3) & ""), New SmartParam("@seq_nbr", CShort(Charge.Index)),
+                           New SmartParam("@emr_uniq_id", McGuid(Charge.EMRUniqID)), New SmartParam("@narrative", Charge.Narrative & ""),
+                           New SmartParam("@tnpb", Charge.TransferNonParBalInd & ""))
+                    Return -1
+
+                Case "Update Charge"
+                    ' A charge on file: the managed-care results (amount and its portions).
                     McExec("UPDATE charges SET amt = @amt, cob1_amt = @cob1, cob2_amt = @cob2, cob3_amt = @cob3, pat_amt = @pat, transfer_nonpar_bal_ind = @tnpb WHERE practice_id = @practice_id AND charge_id = @charge_id",
-                           New SmartParam("@amt", CDec(IIf(Len(Charge.Amount & "") = 0, 0, Charge.Amount))), New SmartParam("@cob1", Charge.COB1Amount),
+                           New SmartParam("@amt", McAmount(Charge.Amount)), New SmartParam("@cob1", Charge.COB1Amount),
                            New SmartParam("@cob2", Charge.COB2Amount), New SmartParam("@cob3", Charge.COB3Amount), New SmartParam("@pat", Charge.PatientAmount),
                            New SmartParam("@tnpb", Charge.TransferNonParBalInd & ""), New SmartParam("@practice_id", Charge.PracticeID), New SmartParam("@charge_id", New Guid(Charge.Id)))
                     Return -1
@@ -155,6 +187,24 @@ Partial Public Class MITAREXManagedCare
     Private Sub McExec(ByVal sSQL As String, ByVal ParamArray aParms() As SmartParam)
         gcODBC.GetDataBaseClient().ExecuteNonQuery(sSQL, aParms)
     End Sub
+
+    ' An id column's value: the GUID, or NULL when blank.
+    Private Shared Function McGuid(ByVal v As Object) As Object
+        If Len(Trim(v & "")) = 0 Then Return DBNull.Value
+        Return New Guid(Trim(CStr(v)))
+    End Function
+
+    ' A date column's value: NULL for an unset date.
+    Private Shared Function McDate(ByVal d As Date) As Object
+        If d.Year < 1900 Then Return DBNull.Value
+        Return d
+    End Function
+
+    ' An amount: 0 when blank.
+    Private Shared Function McAmount(ByVal v As Object) As Decimal
+        If Len(Trim(v & "")) = 0 Then Return 0D
+        Return CDec(v)
+    End Function
 
     Private Shared Function NullToEmpty(ByVal v As Object) As Object
         If IsDBNull(v) Then Return Nothing

@@ -75,6 +75,10 @@ Public Enum Limit
     ngEMDPedsProvider
     ngRTAPractice
     ngPOPHProvider
+    ' Another version's names (100 EligibilityReferral): the RTS provider limit; the products limit has
+    ' no counterpart here.
+    RtsProviders = ngRTSProvider
+    PRODUCTS = 9601
 End Enum
 
 ''' <summary>
@@ -176,6 +180,8 @@ Public Enum Product
     AMB
     ' The product the Rosetta management console (190) logs in to.
     NGEnterprise
+    ' Real-time eligibility and referral as 100 EligibilityReferral names it; no counterpart here.
+    Rts = 9601
 End Enum
 
 Public Enum LimitType

@@ -253,6 +253,11 @@ Public Enum EventIDConstants
 	' sent (the event's message says whether it was sent or answered).
 	ngEligibilityInquiry = mmEligibilityInquiryIssue
 	ngNewReferralRequestSent = mmReferralRequestIssue
+	' Another version's names (100 EligibilityReferral): the eligibility request (sent or answered, as
+	' 033's); two real-time request events with no counterpart here.
+	ElgRefRequest = mmEligibilityInquiryIssue
+	sieAgCSRGridTBB = 9601
+	sieAgCSRGridSSN = 9602
 End Enum
 
 
@@ -292,6 +297,9 @@ Public Enum SourceIDConstants
 	etSourceID2 = 2
 	' Another version's name (033 InsuranceRts): the patient's person id.
 	ngPatientPersonID = mmSourcePersonID
+	' Another version's names (100 EligibilityReferral): the patient's person id.
+	siePatient = mmSourcePersonID
+	PatientPersonId = mmSourcePersonID
 End Enum
 
 ''' <summary>

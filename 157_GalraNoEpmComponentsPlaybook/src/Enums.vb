@@ -245,4 +245,10 @@ Public Enum QBCalls
     mmICD9PrintFromSearch = 5132
     mmSIMPrintFromSearch = 5133
     mmChangePatient = 5134
+    ' Another version's names (100 EligibilityReferral): run the next auto-flow form; an authorization's
+    ' number changed; a new referral started, and the next flow handed back, with no counterpart here.
+    ExecuteEvent = mmWRAutoFlowNextFlow
+    PB_UPDATE_CERT_NBR_GRID = mmWRAuthAuthNbrChange
+    msg_NEWREF_Creation = 9601
+    msg_FLOW_NEXT = 9602
 End Enum

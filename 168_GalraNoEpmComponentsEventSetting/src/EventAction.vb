@@ -29,4 +29,6 @@ Public Enum EventAction
     ngEALoadAlphaSSN
     ngEALoadIPAddress
     ngEAClickComboMultiAll
+    ' Another version's action (100 EligibilityReferral), no counterpart here.
+    GetFromTo = 9601
 End Enum

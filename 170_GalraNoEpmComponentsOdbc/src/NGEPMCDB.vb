@@ -640,7 +640,7 @@ Public Class NGEPMCDB
            DBExecDirectAsync = moDB.DBExecDirectAsync(bInProgress, lHstmt, sSQL, sError)
        End Function
 
-       Public Function DBFormat(ByVal sItem As String, ByVal iType As TransTypeFormat, ByVal bSwitch As Boolean) As String
+       Public Function DBFormat(ByVal sItem As String, ByVal iType As TransTypeFormat, Optional ByVal bSwitch As Boolean = False) As String
            DBFormat = moDB.DBFormat(sItem, iType, bSwitch)
 	End Function
 

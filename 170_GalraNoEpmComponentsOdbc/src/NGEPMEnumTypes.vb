@@ -16,6 +16,9 @@ Public Enum DBMSList
   kOracle = ngOracle
   ' Another version's name (166 SystemSetup).
   DBMS_ORCL = ngOracle
+  ' Another version's names (100 EligibilityReferral); PostgreSQL has no counterpart here.
+  SQLServer = ngSqlServer
+  POSTGRES = 9601
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.

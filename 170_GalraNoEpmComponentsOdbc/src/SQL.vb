@@ -300,6 +300,22 @@ Public Enum TransTypeFormat
     NoQuotesWithCommaIfNotNull = 190
     eDateFormat = 191
     ngDtGregorian = 192
+    ' Another version's names (100 EligibilityReferral): plain text, whole numbers, ccyymmdd dates
+    ' and a date as it is; a code list shown as code or full description has no counterpart here.
+    ngRaw = mmFormatText
+    tsPlainNoDelimiter = mmFormatText
+    DBString = mmFormatText
+    mmTTqtString = mmFormatText
+    TRANS_TYPE_FORMAT_STRING = mmFormatText
+    QuotedString = mmFormatText
+    eString = mmFormatText
+    Str = mmFormatText
+    TRANS_TYPE_FORMAT_NUMERIC = mmFormatInt
+    TRANS_TYPE_FORMAT_DATE_8 = mmFormatDateBizDocsList
+    SHORTDATE = mmFormatDate
+    DBDateShort = mmFormatDateBizDocsList
+    DBDATE = mmFormatDateBizDocsList
+    CODE_OR_FULL = 960
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -330,6 +346,18 @@ Public Enum SignatureFormat
     ModuleNameOnly = -5
     ngSingleSequence = -6
     Current_User_ID_With_Comma_First = -7
+    ' Another version's names (100 EligibilityReferral): no signature; who changed the row and when;
+    ' who created it as well; two with no counterpart here.
+    ngNone = mmSigNone
+    tsNoHistory = mmSigNone
+    TSSQL_SIGNATURE_OFF = mmSigNone
+    DefaultSignature = mmSigPartial
+    Signature = mmSigPartial
+    TSSQL_SIGNATURE_ON = mmSigPartial
+    DBInsertSigReq = mmSigFull
+    mmTTeSFall = mmSigFull
+    SigImage = -9601
+    eNowPkg = -9602
 End Enum
 
 ''' <summary>

@@ -724,6 +724,9 @@ Public Enum EnterprisePreferenceKeyID
 	ServiceItemsSearchDefaultSimLibrary = 4186
 	' Alerts may be written for all practices of the enterprise (235 SystemForms alert notes).
 	ngAllowAlertsAllPractices = 4187
+	' Eligibility and referral (100 EligibilityReferral): benefits set up by payer; the signature choice.
+	BenefitsPayerSetup = 9601
+	SIGNATURE_SELECTION = 9602
 End Enum
 
 ''' <summary>

@@ -1326,4 +1326,9 @@ Public Enum PreferenceKeyID As Integer
     CoreHCPVerifyServiceCode2 = 9304
     CoreHCPVerifyServiceCode3 = 9305
 
+    ' Eligibility and referral (100 EligibilityReferral): request every payer of the patient (COB), the
+    ' practice's eligibility profile library and its claim status profile library.
+    EligibilityLoopCOBs = 9601
+    REAL_PRACTICE_ELIGIBILITY_LIB = 9602
+    ELIG_CLAIMS_STATUS_PROFILE_LIB_ID = 9603
 End Enum

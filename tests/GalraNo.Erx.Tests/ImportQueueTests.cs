@@ -82,6 +82,8 @@ namespace GalraNo.Erx.Tests
         private const string Spi = "1234567890123";
         private const string NewRxID = "0B8E8C1A2D3F4A5B9C6D7E8F90A1B2C3";
         private const string VerifyID = "5C7D9E1F2A3B4C5D6E7F8091A2B3C4D5";
+        private const string OddID = "9D8C7B6A5F4E3D2C1B0A998877665544";
+        private const string OutID = "1A2B3C4D5E6F708192A3B4C5D6E7F809";
         private static readonly string Folder = AppDomain.CurrentDomain.BaseDirectory;
 
         private readonly NetworkServer m_Server;
@@ -96,7 +98,11 @@ namespace GalraNo.Erx.Tests
             Exec("INSERT INTO nextmd_db_version (version_number) VALUES ('5.8.0.51')");
             Config("SITE_ID", Site);
             Config("SS_MSG_IMPORT_URL", m_Server.Url);
-            Config("ENABLE_IMPORT", "True");
+            Config("SS_MSG_EXPORT_URL", m_Server.Url);
+            // The plug-in's switch for this machine, as the configuration screens save it under the plug-in's
+            // name (blank: its resource strings are placeholders).
+            Exec("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES ('', @instance, 'ENABLED', 'True')",
+                new SmartParam("@instance", Environment.MachineName));
         }
 
         public void Dispose()
@@ -131,9 +137,12 @@ namespace GalraNo.Erx.Tests
         private static void Clean()
         {
             Exec("DELETE FROM nextmd_db_version WHERE version_number = '5.8.0.51'");
-            Exec("DELETE FROM surescripts_config WHERE config_id IN ('SITE_ID', 'SS_MSG_IMPORT_URL', 'ENABLE_IMPORT')");
+            Exec("DELETE FROM surescripts_config WHERE config_id IN ('SITE_ID', 'SS_MSG_IMPORT_URL', 'SS_MSG_EXPORT_URL')");
+            Exec("DELETE FROM surescripts_msg_export WHERE message_id = @a", new SmartParam("@a", OutID));
+            Exec("DELETE FROM configuration_options WHERE app_name = '' AND instance_name = @instance", new SmartParam("@instance", Environment.MachineName));
             Exec("DELETE FROM erx_message_history WHERE message_id IN (@a, @b)", new SmartParam("@a", Utility.ToGuid(NewRxID)), new SmartParam("@b", Utility.ToGuid(VerifyID)));
-            Exec("DELETE FROM surescripts_msg_import WHERE message_id = @a", new SmartParam("@a", VerifyID));
+            Exec("DELETE FROM erx_message_history WHERE message_id = @a", new SmartParam("@a", Utility.ToGuid(OddID)));
+            Exec("DELETE FROM surescripts_msg_import WHERE message_id IN (@a, @b)", new SmartParam("@a", VerifyID), new SmartParam("@b", OddID));
         }
 
         // A message the pharmacy's system sends to the practice over the network.
@@ -151,10 +160,15 @@ namespace GalraNo.Erx.Tests
 
         private int Pending()
         {
+            return Download(Site).Rows.Count;
+        }
+
+        private DataTable Download(string site)
+        {
             var data = new DataSet();
             using (var ws = new SureScriptsERX.SureScripts.SureScriptsWebServicev4 { Url = m_Server.Url })
-                ws.DownloadData(Site, ref data);
-            return data.Tables[0].Rows.Count;
+                ws.DownloadData(site, ref data);
+            return data.Tables[0];
         }
 
         [Fact]
@@ -174,17 +188,42 @@ namespace GalraNo.Erx.Tests
             string xml = new CommunicationMessageWriter(enumMessageSchema.newrx010).WriteXML(verify);
             Send(VerifyID, "Verify", xml);
 
-            var dsnX = new GalraNo.GaldaRel.Data.OdbcDataSource(Dsn, User, Password);
-            var cfgX = new GalraNo.SureScripts.Plugins.Import.SureScriptsERXImportConfig(dsnX, Environment.MachineName);
-            Console.WriteLine("cfg {0} {1} {2}", cfgX.Enabled, cfgX.ImportUrl, cfgX.SiteID);
-            var mX = new GalraNo.SureScripts.Plugins.Import.SS_Import_Message(dsnX, cfgX, null, new GalraNo.SureScripts.Plugins.ProcessorLog());
-            Console.WriteLine("DL {0} pending {1}", mX.DownloadData(), Pending());
-            Console.WriteLine("Parse {0}", mX.ParseMessage(xml));
-            //DBG
+            new GaldaRelPollingService(Path.Combine(Folder, "GaldaRelServices.dat")).PollNow();
 
             Assert.Equal(xml, Value("SELECT message FROM surescripts_msg_import WHERE message_id = @id", new SmartParam("@id", VerifyID)));
             Assert.Equal("Verified", Value("SELECT response_type FROM erx_message_history WHERE message_id = @id", new SmartParam("@id", Utility.ToGuid(NewRxID))));
             Assert.Equal(0, Pending());
+        }
+
+        [Fact]
+        public void AMessageOfAKindTheImportDoesNotHandleIsKeptAndAnsweredAsAnErrorSoTheNetworkStopsOfferingIt()
+        {
+            string xml = "<Message version=\"010\"><Header><To>mailto:" + Spi + ".spi@surescripts.com</To><From>mailto:7654321.ncpdp@surescripts.com</From>" +
+                "<MessageID>" + OddID + "</MessageID></Header><Body><Unheard/></Body></Message>";
+            Send(OddID, "Unheard", xml);
+
+            new GaldaRelPollingService(Path.Combine(Folder, "GaldaRelServices.dat")).PollNow();
+
+            Assert.Equal(xml, Value("SELECT message FROM surescripts_msg_import WHERE message_id = @id", new SmartParam("@id", OddID)));
+            Assert.Equal("unrecognized", Value("SELECT message_type FROM erx_message_history WHERE message_id = @id", new SmartParam("@id", Utility.ToGuid(OddID))));
+            Assert.Equal(0, Pending());
+        }
+
+        [Fact]
+        public void PollSendsAQueuedNewRxToTheNetworkAndKeepsItsAnswer()
+        {
+            string newRx = "<Message version=\"010\"><Header><To>mailto:7654321.ncpdp@surescripts.com</To><From>mailto:" + Spi + ".spi@surescripts.com</From>" +
+                "<MessageID>" + OutID + "</MessageID></Header><Body><NewRx><MedicationPrescribed><DrugDescription>Amoxicillin 500 MG Oral Capsule</DrugDescription>" +
+                "<DrugCoded><ProductCode>00093310905</ProductCode></DrugCoded></MedicationPrescribed></NewRx></Body></Message>";
+            using (var db = new GalraNo.NextMD.Data.ClientDatabaseConnection(new GalraNo.GaldaRel.Data.OdbcDataSource(Dsn, User, Password)))
+                Assert.True(Utility.WriteMessageToDB(newRx, enumMessageType.NewRx, OutID, "P", "1", db));
+
+            new GaldaRelPollingService(Path.Combine(Folder, "GaldaRelServices.dat")).PollNow();
+
+            Assert.Equal("S", Value("SELECT status FROM surescripts_msg_export WHERE message_id = @id", new SmartParam("@id", OutID)));
+            Assert.Equal("000", Value("SELECT response_status FROM surescripts_msg_export WHERE message_id = @id", new SmartParam("@id", OutID)));
+            DataRow sent = Download(Pharmacy).Select("message_id = '" + OutID + "'")[0];
+            Assert.Equal(enumMessageType.NewRx, new MessageIdentifier(sent["message_text"].ToString()).GetMessageType());
         }
     }
 }

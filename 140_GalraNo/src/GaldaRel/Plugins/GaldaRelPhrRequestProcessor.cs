@@ -51,7 +51,7 @@ namespace GalraNo.GaldaRel.Plugins
             PHRDatabaseSetting setting = new PHRDatabaseSetting(this.Config, this.Config, this.Config);
             Logger.Trace(m_LogWriter, "Initializing Rosetta Proxy");
 
-            using (GalraNo.GaldaRel.Data.ClientDatabaseConnection dbConnection = this.GetDBConnection())
+            using (ClientDatabaseConnection dbConnection = this.GetDBConnection())
             {                
                 dbConnection.Version.ToString();
 

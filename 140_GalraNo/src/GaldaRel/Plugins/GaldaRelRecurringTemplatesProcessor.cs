@@ -60,7 +60,7 @@ namespace GalraNo.GaldaRel.Plugins
                    GaldaRelTemplateSetCollection templateSets = new GaldaRelTemplateSetCollection(cdb, true); //hack to look at all template sets including deleted
                    if (templateSets.Count != 0)  //Fix for bug 4045
                    {
-                        FireEvent("Beginning " + this.Config.Name, Messages.enumQueueProcessorMessageType.Information);
+                        FireEvent("Beginning " + this.Config.Name, enumQueueProcessorMessageType.Information);
 
                         // The (DateTime) cast is safe because m_LastPollTime was set just above.
                         GaldaRelTemplateAssignmentCollection assignments = new GaldaRelTemplateAssignmentCollection(cdb, (DateTime)m_LastPollTime);
@@ -74,7 +74,7 @@ namespace GalraNo.GaldaRel.Plugins
                                 // assignment is logged and the loop goes on, so only the last
                                 // error is returned.
                                 asg.SendNextRecurrence(cdb, templateSets.FindById(asg.TemplateSetId)[0], m_ServiceAccount);
-                                FireTransCompleteEvent("Recurring Template Assignment Processed : " + asg.Id, Messages.enumQueueProcessorMessageType.Success, 0, true, sRefNo);
+                                FireTransCompleteEvent("Recurring Template Assignment Processed : " + asg.Id, enumQueueProcessorMessageType.Success, 0, true, sRefNo);
                             }
                             catch (Exception ex)
                             {
@@ -95,7 +95,7 @@ namespace GalraNo.GaldaRel.Plugins
          }
          finally
          {
-            FireEvent("Finishing " + this.Config.Name, Messages.enumQueueProcessorMessageType.Information);
+            FireEvent("Finishing " + this.Config.Name, enumQueueProcessorMessageType.Information);
          }
 
 

@@ -99,7 +99,7 @@ namespace GalraNo.GaldaRel.Plugins
         public GaldaRelSyncMedAssignmentsProcessor(CoreDataObjs.OdbcDataSource dsn, string instanceName)
             : base(dsn, new GaldaRelSyncMedAssignmentsConfig(dsn, instanceName))
         {
-            using (CoreDataObjs.ClientDatabaseConnection cdb = this.GetDBConnection())
+            using (ClientDatabaseConnection cdb = this.GetDBConnection())
             {
                 CoreDataObjs.ExportAuditData data =  null;
                 FireEvent("Audit Export functionality will be used", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
@@ -139,7 +139,7 @@ namespace GalraNo.GaldaRel.Plugins
 
             try
             {
-                using (CoreDataObjs.ClientDatabaseConnection cdb = this.GetDBConnection())
+                using (ClientDatabaseConnection cdb = this.GetDBConnection())
                 {                  
                         this.FireEvent("Beginning Bulk Medication Assignemnt Export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
                         // The presence of this table decides which mode the cycle uses. With it,
@@ -279,7 +279,7 @@ namespace GalraNo.GaldaRel.Plugins
         /// load of medication records. Errors from the setup steps are only reported as events; the
         /// method goes on regardless.
         /// </summary>
-        private void InitializeExportAudit(CoreDataObjs.ClientDatabaseConnection cdb, GalraNo.GaldaRel.Data.ExportAuditData data)
+        private void InitializeExportAudit(ClientDatabaseConnection cdb, GalraNo.GaldaRel.Data.ExportAuditData data)
         {
             #region Export Audit Staff
             string error = string.Empty;
@@ -486,7 +486,7 @@ namespace GalraNo.GaldaRel.Plugins
             {
                 this.FireEvent("Beginning Bulk Medication Definition Export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
 
-                using (CoreDataObjs.ClientDatabaseConnection cdb = this.GetDBConnection())
+                using (ClientDatabaseConnection cdb = this.GetDBConnection())
                 {
                     // Definitions are selected by last run time only. This processor has no audit
                     // tracking, so a cycle that fails part way does not resend what it missed
@@ -665,7 +665,7 @@ namespace GalraNo.GaldaRel.Plugins
             
             try
             {
-                using (CoreDataObjs.ClientDatabaseConnection cdb = this.GetDBConnection())
+                using (ClientDatabaseConnection cdb = this.GetDBConnection())
                 {
 
                     this.FireEvent("Beginning Bulk Pharmacy Export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);

@@ -28,12 +28,12 @@ using GalraNo.NextMD;
 
 namespace GalraNo.NextMD.Plugins
 {
-    [GalraNo.NextMD.Attributes.LegacyGlobalizedNameAttribute("LegacyNameNextMDImport", typeof(NextMDImportConfig), @"GalraNo.NextMD.Properties.Resources")]
-    [GalraNo.NextMD.Attributes.GlobalizedDescriptionAttribute("DescriptionNextMDImport", typeof(NextMDImportConfig), @"GalraNo.NextMD.Properties.Resources")]
-    [GalraNo.NextMD.Attributes.QueueProcessorConfigClass(typeof(NextMDImportConfig))]
-    [GalraNo.NextMD.Attributes.QueueProcessorMinDBVersion]
-    [GalraNo.NextMD.Attributes.GlobalizedNameAttribute("NameNextMDImport", typeof(NextMDImportConfig), @"GalraNo.NextMD.Properties.Resources")]
-    [GalraNo.NextMD.Attributes.GlobalizedCategoryAttribute("CategoryNextMD", typeof(NextMDImportConfig), @"GalraNo.NextMD.Properties.Resources")]
+    [LegacyGlobalizedNameAttribute("LegacyNameNextMDImport", typeof(NextMDImportConfig), @"GalraNo.NextMD.Properties.Resources")]
+    [GlobalizedDescriptionAttribute("DescriptionNextMDImport", typeof(NextMDImportConfig), @"GalraNo.NextMD.Properties.Resources")]
+    [QueueProcessorConfigClass(typeof(NextMDImportConfig))]
+    [QueueProcessorMinDBVersion]
+    [GlobalizedNameAttribute("NameNextMDImport", typeof(NextMDImportConfig), @"GalraNo.NextMD.Properties.Resources")]
+    [GlobalizedCategoryAttribute("CategoryNextMD", typeof(NextMDImportConfig), @"GalraNo.NextMD.Properties.Resources")]
     public class NextMDImportQueue : QueueProcessorWithMessageHandlersBase<NextMDImportConfig>
     {
         /// <summary>
@@ -41,7 +41,7 @@ namespace GalraNo.NextMD.Plugins
         /// </summary>
         /// <param name="dsn">Database cconnection string</param>
         /// <param name="instanceName">Service instance name</param>
-        public NextMDImportQueue(GalraNo.NextMD.Data.OdbcDataSource dsn, string instanceName)
+        public NextMDImportQueue(OdbcDataSource dsn, string instanceName)
             : base(dsn, new NextMDImportConfig(dsn, instanceName), new string[] { "EMRDataUploadTransTypes.xml", "NextMDTransactionTypes.xml" })
         {
             m_Enterprises = null;
@@ -804,7 +804,7 @@ namespace GalraNo.NextMD.Plugins
             return success;
         }
 
-        public GalraNo.NextMD.Interfaces.NGRosettaProxy RosettaAgents { get { return m_RosettaAgents; } }
+        public GalraNo.GaldaRel.Interfaces.NGRosettaProxy RosettaAgents { get { return m_RosettaAgents; } }
 
         private NextMDEnterpriseCollection m_Enterprises;
         private int m_RefreshCount;

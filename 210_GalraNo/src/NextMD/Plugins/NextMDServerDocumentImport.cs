@@ -315,7 +315,7 @@ namespace GalraNo.NextMD.Plugins
                     MessageTypes = MessageTypesNTier;
                 }
 
-                FireEvent("Beginning Patient Portal Document Import Poll : " + Name, Messages.enumQueueProcessorMessageType.Information);
+                FireEvent("Beginning Patient Portal Document Import Poll : " + Name, enumQueueProcessorMessageType.Information);
 
                 NextMDImportMessageCollection ImportItems = null;
 
@@ -373,14 +373,14 @@ namespace GalraNo.NextMD.Plugins
             }
             catch (Exception ex)
             {
-                FireEvent("Error During  Patient Portal Document Import Poll : " + Name, Messages.enumQueueProcessorMessageType.Error);
+                FireEvent("Error During  Patient Portal Document Import Poll : " + Name, enumQueueProcessorMessageType.Error);
 
                 RetVal = UtilityFunctions.RecursiveExceptionMessage(ex);
                 notifySupport(RetVal);
             }
             finally
             {
-                FireEvent("Ending Patient Portal Document Import Poll : " + Name, Messages.enumQueueProcessorMessageType.Information);
+                FireEvent("Ending Patient Portal Document Import Poll : " + Name, enumQueueProcessorMessageType.Information);
             }
             return RetVal;
         }
@@ -485,14 +485,14 @@ namespace GalraNo.NextMD.Plugins
                 RC = false;
                 RetVal = "Error Occured Handling Document Import Message : " +  iImport.Id + " -- " +  UtilityFunctions.RecursiveExceptionMessage(exc);
 
-                FireEvent(UtilityFunctions.RecursiveExceptionMessage(exc), Messages.enumQueueProcessorMessageType.Error);
+                FireEvent(UtilityFunctions.RecursiveExceptionMessage(exc), enumQueueProcessorMessageType.Error);
                 notifySupport(RetVal);
             }
             finally
             {
                 // If an exception occurs before the tick count is read, t is still 0 and the
                 // reported duration is the raw tick count.
-                FireTransCompleteEvent(RetVal, Messages.enumQueueProcessorMessageType.EndSendMsg, Environment.TickCount - t, RC, iImport.Type);
+                FireTransCompleteEvent(RetVal, enumQueueProcessorMessageType.EndSendMsg, Environment.TickCount - t, RC, iImport.Type);
             }
             return RetVal;
         }
@@ -557,12 +557,12 @@ namespace GalraNo.NextMD.Plugins
                 RC = false;
                 RetVal = "Error Occured Handling Import Message : " + iImport.Id + " -- " + UtilityFunctions.RecursiveExceptionMessage(exc);
 
-                FireEvent(UtilityFunctions.RecursiveExceptionMessage(exc), Messages.enumQueueProcessorMessageType.Error);
+                FireEvent(UtilityFunctions.RecursiveExceptionMessage(exc), enumQueueProcessorMessageType.Error);
                 notifySupport(RetVal);
             }
             finally
             {
-                FireTransCompleteEvent(RetVal, Messages.enumQueueProcessorMessageType.EndSendMsg, Environment.TickCount - t, RC, iImport.Type);
+                FireTransCompleteEvent(RetVal, enumQueueProcessorMessageType.EndSendMsg, Environment.TickCount - t, RC, iImport.Type);
             }
             return RetVal;
         }

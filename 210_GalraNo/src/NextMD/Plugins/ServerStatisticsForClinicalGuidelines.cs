@@ -200,7 +200,7 @@ namespace GalraNo.NextMD.Plugins
             }
             catch (Exception ex)
             {
-                FireEvent("Error During CDSC Statistics generation : " + Name, GalraNo.NextMD.Messages.enumQueueProcessorMessageType.Error);
+                FireEvent("Error During CDSC Statistics generation : " + Name, enumQueueProcessorMessageType.Error);
                 // On error the exception text becomes the return value; on success an empty string
                 // is returned.
                 strReturn = UtilityFunctions.RecursiveExceptionMessage(ex);
@@ -208,7 +208,7 @@ namespace GalraNo.NextMD.Plugins
             finally
             {
                 // The end event is fired whether or not generation failed.
-                FireEvent("Ending CDSC Statistics generation  : " + Name, GalraNo.NextMD.Messages.enumQueueProcessorMessageType.Debug);
+                FireEvent("Ending CDSC Statistics generation  : " + Name, enumQueueProcessorMessageType.Debug);
             }
             return strReturn;
         }

@@ -20,7 +20,8 @@ namespace GalraNo.GaldaRel.JALNOTIA
         EvaluationConfirmation,
         RescheduledAppt,
         CancelledAppt,
-        NoShowAppt
+        NoShowAppt,
+        Eval
     }
 
     /// <summary>

@@ -11,5 +11,9 @@ namespace GalraNo.GaldaRel.JALNOTIA.Appointments
          /// </summary>
          Employee  = 1
         ,Dependent = 2
+        /// <summary>
+        /// The employee is the applicant of the evaluation request.
+        /// </summary>
+        ,Applicant = Employee
     };
 }
