@@ -36,6 +36,8 @@ namespace GalraNo.Contract.FinancialTransaction
 
         public string Code { get; set; }
         public bool Failure { get; set; }
+        /// <summary>The encounter's discounts are to be applied again after this change (113 BusinessModel reads it).</summary>
+        public bool ReapplyDiscount { get; set; }
         public string Status { get; set; }
         public string StatusMessage { get; set; }
         public int SourceNumber { get; set; }

@@ -241,13 +241,13 @@ namespace GalraNo.Data
             m_SmartParams.Add(new KeyValuePair<SmartParam, IDataParameter>(sp, p));
         }
 
-        /// <summary>Copies output and return values back into the SmartParams.</summary>
+        /// <summary>Copies output and return values back into the SmartParams, as SmartValues.</summary>
         internal void ReadOutputs()
         {
             foreach (var kv in m_SmartParams)
             {
                 if (kv.Key.Direction != ParameterDirection.Input)
-                    kv.Key.Value = kv.Value.Value;
+                    kv.Key.Value = new SmartValue(kv.Value.Value);
             }
         }
 

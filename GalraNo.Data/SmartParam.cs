@@ -37,6 +37,12 @@ namespace GalraNo.Data
         {
         }
 
+        /// <summary>An output parameter typed by its .NET type, without a value of its own.</summary>
+        public SmartParam(string name, Type type, ParameterDirection direction)
+            : this(name, null, ToDbDataType(type), direction)
+        {
+        }
+
         private static DBCommand.DbDataTypes? ToDbDataType(Type type)
         {
             if (type == null) return null;

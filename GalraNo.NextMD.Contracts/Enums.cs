@@ -102,7 +102,11 @@ namespace GalraNo.GaldaRel.Contracts
         Days,
         // The same units under the names some queue processors give them.
         Second = Seconds,
-        Minute = Minutes
+        Minute = Minutes,
+        // Set by processors that poll on their own schedule; the scheduler reads them as Hours.
+        PollingIntervalNone,
+        Immediate,
+        DailyAfterFixedTime
     }
 
     /// <summary>Where a queue processor may run.</summary>

@@ -72,6 +72,17 @@ namespace GalraNo.NextMD.Data
             m_LogTargetName = logTargetName ?? string.Empty;
         }
 
+        /// <summary>A connection under the given process instance; enableLogging names the
+        /// instance as the log target.</summary>
+        public ClientDatabaseConnection(OdbcDataSource dsn, bool isServerDB, InstanceMgr instance, bool enableLogging)
+            : base(instance, dsn.Dsn,
+                   dsn.UseWindowsAuthentication || string.IsNullOrEmpty(dsn.Uid) ? null : dsn.Uid,
+                   dsn.UseWindowsAuthentication || string.IsNullOrEmpty(dsn.Uid) ? null : dsn.Password)
+        {
+            m_IsServerDB = isServerDB;
+            m_LogTargetName = enableLogging ? instance.Name : string.Empty;
+        }
+
         /// <summary>True for the portal server's own database.</summary>
         public bool IsNextMDServerDB
         {

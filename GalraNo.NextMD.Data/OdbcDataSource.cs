@@ -26,6 +26,8 @@ namespace GalraNo.GaldaRel.Data
 
         public bool IsPortalServerDB { get; set; }
 
+        public bool IsProductionDatabase { get; set; }
+
         public override string ToString()
         {
             return Dsn;
@@ -58,6 +60,12 @@ namespace GalraNo.GaldaRel.Data
             Password = password;
         }
 
+        public OdbcDataSource(string dsn, string uid, string password, string databaseType)
+            : this(dsn, uid, password)
+        {
+            DatabaseType = databaseType;
+        }
+
         /// <summary>A copy of another data source's settings.</summary>
         public OdbcDataSource(OdbcDataSource src)
             : this()
@@ -82,8 +90,6 @@ namespace GalraNo.GaldaRel.Data
         public string DatabaseServer { get; set; }
 
         public bool UseWindowsAuthentication { get; set; }
-
-        public bool IsProductionDatabase { get; set; }
 
         public bool IsSelected { get; set; }
 

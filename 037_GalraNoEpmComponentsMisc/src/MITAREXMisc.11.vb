@@ -55,6 +55,11 @@ Public Enum ClaimTypeEnum
 	ngClaimTypeMutuallyDefined = 23
 	ngClaimTypeDentMaintOrg = 24
 	ngClaimTypeFedEmpPrg = 25
+	' Another version's name (113 BusinessModel): an uninsured (self-pay) claim.
+	ctUninsured = ngClaimTypeSelfpay
+	' The secondary paper claim and the other claim type the business model compares payers with (113).
+	ctHCFASecondary = 26
+	cueNGOther = 27
 End Enum
 
 ''' <summary>
@@ -297,6 +302,60 @@ Public Enum SourceApplication
 	' home-health application.
 	MM = ngSourceEPM
 	HHA = 10
+	' Other versions' names (113 BusinessModel): the clinical, practice-management, imaging and
+	' undefined sources above; the business model's own screens and callers, numbered from 101.
+	EMR = ngSourceEMR
+	ngEMR = ngSourceEMR
+	snxEMR = ngSourceEMR
+	ngSourceEHR = ngSourceEMR
+	AppPM = ngSourceEPM
+	Optika = ngSourceOptik
+	ngSourceNone = ngSourceUndefined
+	Charges = 101
+	appCharges = Charges
+	ngCharge = Charges
+	NgChargeEntry = Charges
+	PaymentPosting = 102
+	appPayment = PaymentPosting
+	epmPayPost = PaymentPosting
+	epmPayPostX = 103
+	epmPostingEOB = 104
+	epmPostngChrg = 105
+	inSimpleCharge = 106
+	Claims = 107
+	ngApplicationClaims = Claims
+	mmSrcAppClaimMaintenance = Claims
+	Insurance = 108
+	ngInsurance = Insurance
+	EN = 109
+	EV = 110
+	TaskTransactions = 111
+	appReconciliations = 112
+	appRefunds = 113
+	mmApplntTransMaintenance = 114
+	ngSchedule = 115
+	ngApplicationAppointmentAcuity = 116
+	ngApplicationOptFin = 117
+	snxBSUI = 118
+	snxPlaybook = 119
+	snxASAP = 120
+	CrystalReports = 121
+	ngSourceReport = CrystalReports
+	EDI = 122
+	WEBAPP = 123
+	eARCommandCenter = 124
+	eRCM = 125
+	mmSOURCE_MINIMAL = 126
+	ngMessageCenter = 127
+	ngSourceInterface = 128
+	' Another version's name (173 NgEpmWrapper): the interface source.
+	SourceApplication_Interface = ngSourceInterface
+	ngSourcePN = 129
+	ngSrcMedNet = 130
+	ngSrcPortal = 131
+	ngSrcSuperbill = 132
+	ngSrcTabletApp = 133
+	ngriskConnect = 134
 End Enum
 
 ''' <summary>

@@ -149,6 +149,11 @@ Public Enum Product
     NGSystemAdmin
     ngBBPManager
     ngReportSvr
+    ' Other versions' names (113 BusinessModel): the practice-management, clinical and managed-care
+    ' products.
+    EPM = ngEPM
+    EMR = ngEMR
+    mmProductManCare = ngManagedCareServer
     ''' <summary>
     ''' Explicit value, which leaves 99 unused.
     ''' </summary>
@@ -182,6 +187,8 @@ Public Enum Product
     NGEnterprise
     ' Real-time eligibility and referral as 100 EligibilityReferral names it; no counterpart here.
     Rts = 9601
+    ' The in-patient clinical product, checked beside the clinical one (113 BusinessModel).
+    InPatientEMR
 End Enum
 
 Public Enum LimitType

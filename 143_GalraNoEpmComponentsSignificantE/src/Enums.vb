@@ -258,6 +258,37 @@ Public Enum EventIDConstants
 	ElgRefRequest = mmEligibilityInquiryIssue
 	sieAgCSRGridTBB = 9601
 	sieAgCSRGridSSN = 9602
+	' Other versions' names (113 BusinessModel): a charge field changed,
+	' the enterprise batch grouping events, an encounter's billing status changed, a charge's credit
+	' date changed, an unposted transaction changed, an encounter created, an encounter or invoice
+	' charge deleted, an encounter insurance deleted and its order changed, a patient discount
+	' created, edited or deleted.
+	CHARGEFIELDCHANGE = mmChargeFieldModified
+	EnterpriseItemCreated = mmEntBatchGroupingCreated
+	EnterprisePracticeAdded = mmPracticeBatchAdded
+	EnterpriseItemCompleted = mmEntBatchGroupingCompleted
+	EnterpriseItemDeleted = mmEntBatchGroupingDeleted
+	ctBillingStatus = mmEncounterStatusChange
+	seBillStatus = mmEncounterStatusChange
+	ngSigEvents_Account_Balance = mmEncounterStatusChange
+	mmCreditDateNbr = mmChargeCreditDateUpdated
+	mmEventCreditDateChanged = mmChargeCreditDateUpdated
+	mmEventTypeTransactionModified = mmUnpostedTransModified
+	mmEvtCreateEncounter = mmNewEncounterCreated
+	ngEventIDDeleteCharge = mmEncounterChargeDeleted
+	ngEventIDDeleteInvoiceCharge = mmInvoiceChargeDeleted
+	sieEncInsDeleted = mmEncounterInsuranceDeleted
+	sieEncInsNewOrder = mmCOBReordered
+	mmEventIDChargeDiscountCreated = mmPatientDiscountCreated
+	mmEventIDChargeDiscountEdited = mmPatientDiscountEdited
+	mmEventIDChargeDiscountDeleted = mmPatientDiscountDeleted
+	' Events of the business model no number above stands for (113 BusinessModel): a charge's
+	' diagnoses logged, an unposted transaction added, a batch transaction's source changed, and a
+	' charge's user-defined price changed.
+	EncounterChargeDiags = 301
+	mmEventTypeTransactionAdded = 302
+	mmEvntIDBatchTransRecSourceModf = 303
+	PAYMENTPROCESSINGEVENTSETTINGS = 307
 End Enum
 
 
@@ -300,6 +331,30 @@ Public Enum SourceIDConstants
 	' Another version's names (100 EligibilityReferral): the patient's person id.
 	siePatient = mmSourcePersonID
 	PatientPersonId = mmSourcePersonID
+
+	' Other versions' names (113 BusinessModel): the first slot (person, patient or account) and the
+	' second (encounter, visit or invoice).
+	mmSource1 = 1
+	mmSourceID1 = 1
+	PatientID = 1
+	PatientIDSource = 1
+	ctPersonID = 1
+	esiPersonID = 1
+	ngPersonID = 1
+	sicPersonID = 1
+	mmSourceIDPatient = 1
+	mmSystemAccountID = 1
+	mmSource2 = 2
+	mmSourceID2 = 2
+	EncounterIDSource = 2
+	EncounterInvoiceID = 2
+	ctEncounterID = 2
+	esiEncID = 2
+	mmEncounterID = 2
+	ngEncounterID = 2
+	sicEncounterID = 2
+	mmSrcEncounterID = 2
+	mmSrcVisitID = 2
 End Enum
 
 ''' <summary>

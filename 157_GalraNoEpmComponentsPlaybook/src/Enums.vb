@@ -15,6 +15,9 @@ Public Enum StatusMsgCalls
     mmStatusReport = 5
     mmStatusUserFlood = 6
     mmStatusFlood = 100
+    ' Other versions' names (113 BusinessModel): the working status while edits run, and back to ready.
+    MMClientStartProgress = mmStatusWorking
+    MMClientNormalStatus = mmStatusReady
 End Enum
 ''' <summary>
 ''' Message codes that modules send each other, matched by their numeric value. The members are not
@@ -22,6 +25,18 @@ End Enum
 ''' member changes which message a receiver sees.
 ''' </summary>
 Public Enum QBCalls
+    ' Calls of the business model (113 BusinessModel) that no other member stands for.
+    MMEncounterSetFilterLvl = 9501
+    MMInvoiceSetFilterLvl = 9502
+    PlayBook_UpdateEncounterInvoiceStatus = 9503
+    QbCallPostChange = 9504
+    USP_INS_Alerts_Transaction = 9505
+    ngObjectModified = 9506
+    qbRecalcFromPrimary = 9507
+    qb_ClassEncounterAction = 9508
+    qb_ClassInvoiceAction = 9509
+    qbcCheckOutRefresh = 9510
+    qbefCmdDefault = 9511
     mmWRCollectPatientPayment = 1001
     mmWRVerifyAppt = 1002
     mmWRCollectedPatPayment = 5001

@@ -12,6 +12,8 @@ Public Enum DBMSList
   ' Another version's names for the same systems (017 ActiveStations, 013 BbpSupport).
   ORACLE = ngOracle
   eSQL = ngSqlServer
+  ' Another version's name (113 BusinessModel).
+  ngDBMSOracle = ngOracle
   ' Another version's name (216 Search).
   kOracle = ngOracle
   ' Another version's name (166 SystemSetup).
@@ -68,6 +70,8 @@ Public Enum CounterMode
   ngCounterModePrint
   ' Another version's name (003 ListBox) for taking the next number of a counter.
   ckCounterGetNext = ngCounterModeGetNext
+  ' The counter's current number, not taken (113 BusinessModel, for the alert service).
+  cmGetCurrent = 101
 End Enum
 Public Enum CounterType
   ngCounterEncounterInvoice = 1
@@ -78,4 +82,7 @@ Public Enum CounterType
   ngCounterICSDocumentNbr
   ngCounterClaimIdNbr
   ngCounterApptNbr
+  ' The alert-type and source counters the business model reads for the alert service (113).
+  ctAlertTypes = 101
+  SourceID = 102
 End Enum

@@ -10,6 +10,8 @@ Public Enum ParmDirection
     ngParmDirectionInput = 1
     ngParmDirectionInputOutput = 2
     ngParmDirectionOutput = 4
+    ' Another version's name (113 BusinessModel).
+    Output = ngParmDirectionOutput
 End Enum
 Public Enum ParmType
     ''' <summary>
@@ -316,6 +318,146 @@ Public Enum TransTypeFormat
     DBDateShort = mmFormatDateBizDocsList
     DBDATE = mmFormatDateBizDocsList
     CODE_OR_FULL = 960
+    ' Other versions' names (113 BusinessModel): the default, text and character formats, written
+    ' as quoted text.
+    mmTransTypeFormatDefault = mmFormatText
+    ttfNone = mmFormatText
+    mmTransDataTypeNone = mmFormatText
+    NoFormat = mmFormatText
+    ftypUnknownOldStyledLoadDataWithNewGeneric = mmFormatText
+    ttString = mmFormatText
+    ttfText = mmFormatText
+    tsString = mmFormatText
+    tsStringDTFUse = mmFormatText
+    TString = mmFormatText
+    TNString = mmFormatBlanktoNullComposite
+    mmString = mmFormatText
+    mmdbString = mmFormatText
+    mmChar = mmFormatText
+    CHARType = mmFormatText
+    CTChar = mmFormatText
+    SQLChar = mmFormatText
+    DBText = mmFormatText
+    SingleQuote = mmFormatText
+    FormatParm_String = mmFormatText
+    TransTypeFormatString = mmFormatText
+    mmTransTypeFormatText = mmFormatText
+    mmTransFormatText = mmFormatText
+    mmTransFormatDateString = mmFormatText
+    mmTransDataTypeString = mmFormatText
+    mmTransDataTypeText = mmFormatText
+    mmTransTypeVarChar = mmFormatText
+    mmTransTypeChar = mmFormatText
+    mmTransTypeTransType = mmFormatText
+    sqlColIsText = mmFormatText
+    sqlColIsChar = mmFormatText
+    sqlColIsVar = mmFormatText
+    TypeNonSQLDateFilter = mmFormatText
+    gbCDIAGNOSIS_FT = mmFormatText
+    giCDIAGNOSIS_FC = mmFormatText
+    DB_MED_REC_NBR = mmFormatMedRecNbr
+    DB_SSN = mmFormatSSNUM
+    mmHyphen = mmFormatText
+    ' Text that is NULL when blank.
+    ttStringNullDelimited = mmFormatBlanktoNullComposite
+    DBNullIfEmpty = mmFormatBlanktoNullComposite
+    DBNullString = mmFormatBlanktoNullComposite
+    NULL_TYPE = mmFormatBlanktoNullComposite
+    TDNumber = mmFormatBlanktoNullComposite
+    ' Whole numbers.
+    ttNumber = mmFormatInt
+    ttNumberCs = mmFormatInt
+    ttNumberAs = mmFormatInt
+    ttfNumeric = mmFormatInt
+    ttfLong = mmFormatInt
+    ngLongType = mmFormatInt
+    INTEGER_TYPE = mmFormatInt
+    [Integer] = mmFormatInt
+    iInteger = mmFormatInt
+    NumType = mmFormatInt
+    xFORMATINTEGER = mmFormatInt
+    SQLTinyint = mmFormatInt
+    SQLNumeric = mmFormatInt
+    DBNumeric = mmFormatInt
+    gcNumeric = mmFormatInt
+    sqlColIsInteger = mmFormatInt
+    mmTransTypeInteger = mmFormatInt
+    mmTransTypeInt = mmFormatInt
+    mmTransFormatLong = mmFormatInt
+    mmTransTypeTransNbr = mmFormatInt
+    mmTransDataTypeSingleNumber = mmFormatInt
+    mmTransTypeFormatNumDefault = mmFormatInt
+    mmNumberLeft = mmFormatInt
+    mmEncodeNumber = mmFormatInt
+    ftypTrailingSignNumeric = mmFormatInt
+    ftypUnknownAutoRosterIDNumberGeneration = mmFormatInt
+    mmTransTypeLogical = mmFormatInt
+    mmTransFormatBoolean = mmFormatInt
+    ' A number that is 0 when blank.
+    mmTransTypeFormatNumZeroDefault = mmFormatNullToZero
+    ' Decimal numbers.
+    Decimal2 = mmFormatFloat
+    CTmmDec = mmFormatFloat
+    sqlColIsFloat = mmFormatFloat
+    mmTransFormatPercentage = mmFormatFloat
+    ' Money.
+    ttfMoney = mmFormatMoney
+    CURRENCY_TYPE = mmFormatMoney
+    mmTransTypeMoney = mmFormatMoney
+    mmTransTypeFormatCurrency = mmFormatMoney
+    mmTTMON = mmFormatMoney
+    iCurrency = mmFormatMoney
+    gcMoney = mmFormatMoney
+    gcMoney000 = mmFormatMoney
+    DBMoney = mmFormatMoney
+    cc_pay_adj_amt = mmFormatMoney
+    ' Dates.
+    mmTTDATE = mmFormatDate
+    mmTransTypeDate = mmFormatDate
+    mmTransFormatDate = mmFormatDate
+    mmTransFormatDateShort = mmFormatDate
+    tcdate = mmFormatDate
+    mmtGLDate = mmFormatDate
+    ODBCDate = mmFormatDate
+    DB_DATE = mmFormatDate
+    mmDBDate = mmFormatDate
+    mmdbDateShort = mmFormatDate
+    mmDate = mmFormatDate
+    mmDateInternal = mmFormatDate
+    mmTypeDate = mmFormatDate
+    DateType = mmFormatDate
+    DateFormat = mmFormatDate
+    TypeDate = mmFormatDate
+    TypeEncDate = mmFormatDate
+    tmDate = mmFormatDate
+    TDATE = mmFormatDate
+    IDate = mmFormatDate
+    xFORMATDATE = mmFormatDate
+    eClientDate = mmFormatDate
+    gceTTFDate = mmFormatDate
+    FarDate = mmFormatDate
+    TransDateOnly = mmFormatDate
+    OnlyDatePart = mmFormatDate
+    Date_YYYYMMDD = mmFormatDateChar8
+    gcMMDDCCYY_NoSlashes = mmFormatDateChar8
+    ' Dates with their time, and row timestamps.
+    FormatDB_DateTime = MMFormatDateTime
+    FormatDateTime = MMFormatDateTime
+    iDateTime = MMFormatDateTime
+    mmTransDataTypeDateTime = MMFormatDateTime
+    TypeEncDateStamp = MMFormatDateTime
+    mmTransTypeTS = mmFormatTimeStamp
+    mmTransTypeTimeStamp = mmFormatTimeStamp
+    mmtRowTimeStamp = mmFormatTimeStamp
+    ' Times of day.
+    mmTTTIME = mmFormatTime
+    mmdbTime = mmFormatTime
+    ftypDBTime = mmFormatTime
+    ' Ids and binary data.
+    ttfGuid = mmFormatUniqueIdentifier
+    mmTransTypeGUID = mmFormatUniqueIdentifier
+    FormatParm_GUID = mmFormatUniqueIdentifier
+    ngBinary = mmFormatBinary
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -358,6 +500,31 @@ Public Enum SignatureFormat
     mmTTeSFall = mmSigFull
     SigImage = -9601
     eNowPkg = -9602
+    ' Other versions' names (113 BusinessModel), by the statement they sign: none where the
+    ' statement writes its own signature columns or is to carry none; who changed the row and
+    ' when on an update; who created it as well on an insert.
+    NO_SIGNATURE = mmSigNone
+    sigNone = mmSigNone
+    sfNoSignature = mmSigNone
+    sigNoCommonSignature = mmSigNone
+    mmNoToken = mmSigNone
+    mmSignatureUpdate = mmSigPartial
+    SigTimeRightNow = mmSigPartial
+    SignatureFormatEncounterPrelist = mmSigPartial
+    sfTechNotSigned = mmSigPartial
+    gcUserName = mmSigPartial
+    ALL = mmSigPartial
+    stfCalc = mmSigPartial
+    ePMC = mmSigPartial
+    SignatureFormatOverWriteColumns = mmSigPartial
+    NGSignatureFormat = mmSigPartial
+    mmSignatureCreate = mmSigFull
+    mmSignatureInsert = mmSigFull
+    mmEnterpriseToken = mmSigFull
+    sfTechNotSignedOnly = mmSigFull
+    ctSIGNOUTPUT = mmSigFull
+    SigAll = mmSigFull
+    Auto = mmSigFull
 End Enum
 
 ''' <summary>

@@ -9,7 +9,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 ''' the current fields against a checkpoint taken at load or after a save. Saving a new record
 ''' builds an INSERT and queues it, so a parent object can run it together with its own statements.
 ''' </summary>
-Public Class NGEPMCETransaction
+Partial Public Class NGEPMCETransaction
     Private msID As String
     Private msTransactionID As String
     Private msCCVendorIDNbr As String

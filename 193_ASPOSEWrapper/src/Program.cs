@@ -127,8 +127,9 @@ return value: -1 - application error, 0 - success");
             String tmpPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase);
             if (appendFinalDirSep)
                 tmpPath += System.IO.Path.DirectorySeparatorChar.ToString();
-            // The pattern matches the literal text "file:\" in any case and removes it.
-            tmpPath = System.Text.RegularExpressions.Regex.Replace(tmpPath, "file:\\\\", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+            // The pattern matches the text "file:" and a "\" after it, if any, in any case and removes it
+            // ("file:\C:\app\" on Windows, "file:/app/" under Mono).
+            tmpPath = System.Text.RegularExpressions.Regex.Replace(tmpPath, "file:\\\\?", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
             return tmpPath;
         }
 

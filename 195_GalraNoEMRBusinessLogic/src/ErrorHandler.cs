@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using System.Collections;
 
 using GalraNo.Core.Logging;
-using GalraNo.Dialogs;
+using GalraNo.EMR.PatientEducation;
 
 using GalraNo.EMR.Cache;
 using GalraNo.EMR.Security;

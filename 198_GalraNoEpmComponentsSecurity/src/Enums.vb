@@ -319,6 +319,24 @@ Public Enum PermPosOperation
     ''' already listed, or it will answer to an existing permission.
     ''' </summary>
     ngPatientPortalRevokeOnlineForm = 986
+    ' Other versions' names (113 BusinessModel): a charge's price override and the override of the
+    ' charge-entry contract edits.
+    mmPermPosOperationOverridePrice = ngChargePriceOverrideSecure
+    ctOverrideChargeEntryContractEdits = ngOverrideChargeEntryContractEditsSecure
+    ' Operations of the business model (113 BusinessModel) that no number above stands for: batch
+    ' owner, a charge changed on a history encounter, a charge transferred, an unapplied transaction,
+    ' and the patient, encounter and entry edits of a new encounter.
+    ctBatchOwner = 1101
+    ChangeChargeHistorical = 1102
+    mmPermPosOperationTransferCharge = 1103
+    UnappliedTransaction = 1104
+    SecurityPosEPMEntry = 1105
+    SecurityPosEncounterEdit = 1106
+    SecurityPosPatientEdit = 1107
+    SecurityPosPatientPatientEdit = 1108
+    ' A charge deleted, and a charge entered (113 BusinessModel, a procedure's delete).
+    ngDeleteChargeSecure = 1109
+    ngEnterChargeSecure = 1110
     ' Asked before a changed note is closed unsaved (235 SystemForms notes); without it changes
     ' are dropped on close.
     ngChartSaveChangesPrompt = 987
@@ -650,4 +668,7 @@ Public Enum PermPosModule
     ''' already listed, 649 and 650 among them, or it would join an existing permission.
     ''' </summary>
     ngMFVaccineBillingSecure = 216
+    ' Other versions' names (113 BusinessModel): the balance control and charge entry modules.
+    ModuleBalanceControl = ngBalanceControlSecure
+    Charges = ngChargeEntrySecure
 End Enum

@@ -5,7 +5,6 @@ namespace GalraNo.GaldaRel.Children { internal static class NamespaceMarker { } 
 namespace GalraNo.GaldaRel.Messages.GaldaRelStaticLibrary { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Patients { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Security { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.Templates { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Client.Plugins { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Core.Audit { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Demographics { internal static class NamespaceMarker { } }

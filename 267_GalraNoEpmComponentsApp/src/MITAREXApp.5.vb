@@ -588,6 +588,10 @@ Public Enum EnterprisePreferenceKeyID
 	mmEntUDSSchoolBasedHlthCenterRequired = 4104
 	mmEntPatientBalanceAlerts = 4105
 	mmEntMultipleCoPayInd = 4106
+	' Enterprise settings the business model reads (113): posted charges may be held, and the
+	' co-pay of a practice's specialty.
+	Charge_Posting_Hold_Enabled = 4301
+	PREF_PMA_COPAY_SPECIALTY = 4302
 	' Card-payment gateway settings of the enterprise (178 PaymentProcessing): which gateways are on,
 	' the name each is shown by, and the gateway sign-in.
 	CPPEnableTransfirst = 4201

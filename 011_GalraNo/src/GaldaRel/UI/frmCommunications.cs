@@ -38,9 +38,7 @@ using Infragistics.Win.UltraWinTab;
  
 using System.Web;
 using DbCommand = System.Data.Common.DbCommand;
-using File = GalraNo.GaldaRel.Data.File;
 using MessageBox = System.Windows.Forms.MessageBox;
-using GaldaRelAuditManager = GalraNo.GaldaRel.Audit.v11306.GaldaRelAuditManager;
 using Path = System.IO.Path;
  
  

@@ -170,3 +170,22 @@ namespace MSDN.Html.Editor
         public Exception ExceptionObject { get; private set; }
     }
 }
+
+namespace GalraNo.GaldaRel.UI
+{
+    /// <summary>A data model that checks its objects before they are saved.</summary>
+    internal interface IValidatable
+    {
+        GalraNo.GaldaRel.Core.ValidationErrorsCollection Validate();
+    }
+
+    /// <summary>Design-time support of the list persistence manager component.</summary>
+    internal class ListControlPersistenceManagerDesigner : System.ComponentModel.Design.ComponentDesigner
+    {
+    }
+
+    /// <summary>Design-time support of the grid persistence manager component.</summary>
+    internal class GridPersistenceManagerDesigner : System.ComponentModel.Design.ComponentDesigner
+    {
+    }
+}

@@ -11,7 +11,6 @@ using GalraNo.GaldaRel.Contracts;
 using GalraNo.GaldaRel.Data;
 using GalraNo.GaldaRel.Practice;
 
-using IGaldaRelForm = GalraNo.GaldaRel.Contracts.IGaldaRelForm;
 using GalraNo.GaldaRel.UI.Plugins.EMR;
 using GalraNo.Util;
 

@@ -1,0 +1,203 @@
+// The e-prescribing message library: the data model of a SureScripts SCRIPT message (header,
+// parties, medications, status) as the readers fill it and the writers write it.
+using System;
+using System.Collections.Generic;
+
+namespace GalraNo.Erx.Data
+{
+    /// <summary>Sex code of a patient; the code is the name after its one-character prefix.</summary>
+    public enum enumGender { _U, _M, _F }
+
+    /// <summary>The application that wrote a message.</summary>
+    public class AppVersion
+    {
+        public string ApplicationVersion = string.Empty;
+    }
+
+    /// <summary>The Header of a message: addresses, ids and the mailbox log-in.</summary>
+    public class RoutingInfo
+    {
+        public string To = string.Empty;
+        public string From = string.Empty;
+        public enumERxMailType ToMailType = enumERxMailType.Unknown;
+        public enumERxMailType FromMailType = enumERxMailType.Unknown;
+        public string MessageID = string.Empty;
+        public string RelatesToMessageID = string.Empty;
+        public string PrescriberOrderNumber = string.Empty;
+        public DateTime SentTime = Utility.DefaultDate();
+        public string LoginID = string.Empty;
+        public string Password = string.Empty;
+        public bool AuthenticateInd;
+        public AppVersion AppVersion = new AppVersion();
+    }
+
+    /// <summary>One id of a party, with its qualifier.</summary>
+    public class Identification
+    {
+        public string ID = string.Empty;
+        public enumSureScriptsIDType IDType = enumSureScriptsIDType.Unknown;
+
+        public Identification() { }
+
+        public Identification(string id, enumSureScriptsIDType idType)
+        {
+            ID = id;
+            IDType = idType;
+        }
+    }
+
+    public class Name
+    {
+        public string LastName = string.Empty;
+        public string FirstName = string.Empty;
+        public string MiddleName = string.Empty;
+    }
+
+    public class Address
+    {
+        public string AddressLine1 = string.Empty;
+        public string AddressLine2 = string.Empty;
+        public string City = string.Empty;
+        public string State = string.Empty;
+        public string Zip = string.Empty;
+    }
+
+    public class erxPatient
+    {
+        public List<Identification> PatientIds = new List<Identification>();
+        public Name Name = new Name();
+        public enumGender Gender = enumGender._U;
+        public DateTime DateOfBirth = Utility.DefaultDate();
+        public Address Address = new Address();
+    }
+
+    public class Prescriber
+    {
+        public List<Identification> PrescriberIDs = new List<Identification>();
+        public Name Name = new Name();
+        public Address Address = new Address();
+    }
+
+    public class Pharmacy
+    {
+        public List<Identification> PharmacyIDs = new List<Identification>();
+        public string StoreName = string.Empty;
+        public Address Address = new Address();
+    }
+
+    public class DrugCoded
+    {
+        public string ProductCode = string.Empty;
+    }
+
+    public class Quantity
+    {
+        public string Value = string.Empty;
+        public string PotencyUnitCode = string.Empty;
+
+        public override string ToString()
+        {
+            return Value;
+        }
+    }
+
+    public class Refills
+    {
+        public enumSureScriptRefillType RefillType = enumSureScriptRefillType.R;
+        public string Quantity = string.Empty;
+    }
+
+    public class Medication
+    {
+        public string DrugDescription = string.Empty;
+        public DrugCoded DrugCoded = new DrugCoded();
+        public Quantity Quantity = new Quantity();
+        public string DaysSupplied = string.Empty;
+        public string Directions = string.Empty;
+        public string Note = string.Empty;
+        public Refills Refills = new Refills();
+        public bool SubstitutionAllowed;
+        public DateTime WrittenDate = Utility.DefaultDate();
+        public DateTime LastFillDate = Utility.DefaultDate();
+    }
+
+    /// <summary>The answer carried by a refill response or a fill request.</summary>
+    public class ApprovalStatus
+    {
+        public enumSureScriptsRefillStatus Response = enumSureScriptsRefillStatus.Approved;
+        public string Note = string.Empty;
+    }
+
+    /// <summary>A Status, Error or Verify message (and the base of every message's header).</summary>
+    public class CommunicationMessage
+    {
+        public RoutingInfo Header = new RoutingInfo();
+        public enumMessageType MessageType = enumMessageType.Status;
+        public string Code = string.Empty;
+        public string DescriptionCode = string.Empty;
+        public string Description = string.Empty;
+    }
+}
+
+namespace GalraNo.Erx
+{
+    using GalraNo.Erx.Data;
+
+    public class NewRxRequest
+    {
+        public RoutingInfo Header = new RoutingInfo();
+        public erxPatient Patient = new erxPatient();
+        public Prescriber Prescriber = new Prescriber();
+        public Pharmacy Pharmacy = new Pharmacy();
+        public Medication MedicationPrescribed = new Medication();
+    }
+
+    public class RxRefillRequest : NewRxRequest
+    {
+        public Medication MedicationDispensed = new Medication();
+    }
+
+    public class RxRefillResponse : NewRxRequest
+    {
+        public ApprovalStatus ApprovalStatus = new ApprovalStatus();
+    }
+
+    public class RxFillRequest : NewRxRequest
+    {
+        public ApprovalStatus ApprovalStatus = new ApprovalStatus();
+    }
+
+    /// <summary>The active span and service level of a prescriber in the directory.</summary>
+    public class DirectoryInfo
+    {
+        public string ServiceLevel = string.Empty;
+        public DateTime ActiveStartTime = Utility.DefaultDate();
+        public DateTime ActiveEndTime = Utility.DefaultDate();
+    }
+
+    public class PrescriberEnrollmentRequest
+    {
+        public RoutingInfo Header = new RoutingInfo();
+        public Prescriber Prescriber = new Prescriber();
+        public DirectoryInfo DirecotryInfo = new DirectoryInfo();
+    }
+
+    public class PrescriberEnrollmentResponse : PrescriberEnrollmentRequest
+    {
+    }
+
+    public class ResponseStatus
+    {
+        public bool Approved;
+    }
+
+    public class EligibilityResponse
+    {
+        public RoutingInfo Header = new RoutingInfo();
+        public erxPatient Patient = new erxPatient();
+        public Prescriber Prescriber = new Prescriber();
+        public string SDPI = string.Empty;
+        public string OrganizationName = string.Empty;
+        public ResponseStatus ResponseStatus = new ResponseStatus();
+    }
+}

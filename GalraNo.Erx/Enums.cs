@@ -1,0 +1,61 @@
+// The e-prescribing message library: the kinds of SureScripts SCRIPT messages, their schema
+// versions and the codes carried in them, as the queue processors and portal handlers use them.
+namespace GalraNo.Erx
+{
+    /// <summary>The kind of a message, named after the element under its Body.</summary>
+    public enum enumMessageType
+    {
+        Unknown, unrecognized, NotApplicable, Undefined, UnknownError,
+        NewRx, NewRxTransaction, RefillRequest, RefillResponse, RxRefillRequest, RxRefillResponse,
+        RxRefillRequestTransaction, RxRefillRequestTransactionResponse,
+        RxFill, RxFillRequest, FillStatus, ReferenceLevelFillStatusUpdate, RxFillIndicatorChange, RxFillIndicatorChangeAcknowledgement,
+        Status, Verified, RxVerification, Error, RxError, FreeStandingErrorResponse, Acknowledgement,
+        CommunicationMessage, Message, GeneralMessageResponse, GenericRequest, GenericResponse,
+        CancelRx, CancelRxResponse, CancelRxResponseDenied,
+        RxChange, RxChangeRequest, RxChangeResponse, RxStatus,
+        RxHistory, RxHistoryRequest, RxHistoryResponse, MedicationHistoryRequest, MedicationHistoryResponse,
+        EligibilityRequest, EligibilityResponse, RxEligibilityRequest, RxEligibilityResponse,
+        DrugFormularyRxBenefitCoverageRequest, DrugFormularyRxBenefitCoverageResponse, RX_BENEFIT_RESPONSE,
+        PrescriberEnrollmentRequest, PrescriberEnrollmentResponse, PrescriberEnrollmentUpdate, PrescriberEnrollmentNotification,
+        PrescriberUnenrollmentRequest, PrescriberUnenrollmentResponse,
+        RxAddPrescriberRequest, RxAddPrescriberResponse, RxDropPrescriberRequest, RxDropPrescriberResponse,
+        RxReplacePrescriberRequest, RxReplacePrescriberResponse, RxUpdatePrescriberRequest, RxUpdatePrescriberResponse,
+        LanteToProviderUpdateRequest, LanteToProviderUpdateRequestResponse, LanteToProviderUpdateResponse, LanteToProviderUpdateError,
+        PatientCommunicationRequest, PharmacyRxRequest,
+        videntityCountries, videntityRegistration, videntityRepsonse, videntityRevocation, videntityStates
+    }
+
+    /// <summary>The layout (schema version) a message is read or written in.</summary>
+    public enum enumMessageSchema
+    {
+        Unknown, xml, newrx010, newrx011, newrx030, refill030, approved003, denied003, approvecb,
+        Schema005, Schema008, Script2013_01, Script2014_01, v1_0, V10, Version10_6,
+        RxKit, RxReceiver, Communicationv5_6
+    }
+}
+
+namespace GalraNo.Erx.Data
+{
+    /// <summary>Qualifier of an identification in a SCRIPT message.</summary>
+    public enum enumSureScriptsIDType
+    {
+        Unknown, SPI, NPI, DEA, DEANumber, DEAProviderIdentificationNumber, StateLicense, NCPDP, NCPDPID,
+        SureScriptsENAID, ClinicID, LanteToID, PatientID, PatientIdentificationNumber, ExternalPatientCode,
+        DLN, MA, MB, SubscriberSSN, BIN, PlanID, GroupID, CardHolder, PBMMemberID
+    }
+
+    /// <summary>The answer to a refill request.</summary>
+    public enum enumSureScriptsRefillStatus { Approved, ApprovedWithChanges, Denied, DeniedNewPrescriptionToFollow, NO_REFILLS }
+
+    /// <summary>The kind of a mailbox address (the "Qualifier" of To and From).</summary>
+    public enum enumERxMailType { Unknown, SPI, NcpDpId, SS, Dispenser, ClearingHouse, PharmacyRobot, FD, LanteTo }
+
+    /// <summary>The refill qualifier of a medication.</summary>
+    public enum enumSureScriptRefillType { R, PRN, RefillGranted, RenewWithChange, Resupply }
+}
+
+namespace GalraNo.Erx.Enrollment
+{
+    /// <summary>The kind of a row in the message history.</summary>
+    public enum enumEnrollmentType { None, Message, DoctorRegistration, Enrollment, EnrollmentPortal, ErxEpcs, MailOrder, RETAIL, RX }
+}
