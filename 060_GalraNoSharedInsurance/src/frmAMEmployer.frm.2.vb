@@ -12,7 +12,7 @@ Imports GalraNo.Epm.Components.App
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Friend Class frmAMEmployer
-    Inherits Epm.Base.TALBETRABaseForm
+    Inherits Epm.Base.NGEPMBaseForm
 
     Private Sub SetTabOrder()
         SetToTopTabIndex(cmdCancel)

@@ -38,11 +38,11 @@ Partial Friend Class frmAMIns
 		If mcLicense.ValidateLicense(GalraNo.[Shared].Licensing.License.Product.ngEligibility) Then
 			With cboCoverage
 				.Clear()
-				.ListItems.Add(-1, Nothing, "Dental", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageDental), Nothing)
-				.ListItems.Add(-1, Nothing, "Eye", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageVision), Nothing)
-				.ListItems.Add(-1, Nothing, "Medical", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageMedical), Nothing)
-				.ListItems.Add(-1, Nothing, "Prescription", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoveragePharmacy), Nothing)
-				.ListItems.Add(-1, Nothing, "Workers Comp", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageWorkers), Nothing)
+				.ListItems.Add(-1, Nothing, "Dental", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageTypeDental), Nothing)
+				.ListItems.Add(-1, Nothing, "Eye", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageTypeEye), Nothing)
+				.ListItems.Add(-1, Nothing, "Medical", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageTypeMedical), Nothing)
+				.ListItems.Add(-1, Nothing, "Prescription", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageTypePrescription), Nothing)
+				.ListItems.Add(-1, Nothing, "Workers Comp", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageTypeWorkmens), Nothing)
 				.DoClick()
 			End With
 		Else

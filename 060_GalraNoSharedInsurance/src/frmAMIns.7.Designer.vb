@@ -258,7 +258,7 @@ Partial Friend Class frmAMIns
 		Me._vsBenefits_0.Text = "Eligibility and Benefits"
 		Me.ctlHelpEligibility.HelpText = Nothing
 		Me.ctlHelpEligibility.Location = New System.Drawing.Point(35, 378)
-		Me.ctlHelpEligibility.Mode = GalraNo.Epm.Components.UI.NGEPMHelp.DisplayMode.CollapsedText
+		Me.ctlHelpEligibility.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.DisplayMode.CollapsedText
 		Me.ctlHelpEligibility.Name = "ctlHelpEligibility"
 		Me.ctlHelpEligibility.Size = New System.Drawing.Size(563, 50)
 		Me.ctlHelpEligibility.TabIndex = 249
@@ -317,7 +317,7 @@ Partial Friend Class frmAMIns
 		Me._vsBenefits_1.Text = "Financial Information"
 		Me.ctlHelpFinancial.HelpText = Nothing
 		Me.ctlHelpFinancial.Location = New System.Drawing.Point(33, 378)
-		Me.ctlHelpFinancial.Mode = GalraNo.Epm.Components.UI.NGEPMHelp.DisplayMode.CollapsedText
+		Me.ctlHelpFinancial.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.DisplayMode.CollapsedText
 		Me.ctlHelpFinancial.Name = "ctlHelpFinancial"
 		Me.ctlHelpFinancial.Size = New System.Drawing.Size(565, 50)
 		Me.ctlHelpFinancial.TabIndex = 250

@@ -63,8 +63,8 @@ Partial Friend Class frmAMIns
 	Friend WithEvents lstFinancialInfo As GalraNo.Epm.Components.ListBox.MITAREXListBox
 	Friend WithEvents lblEligibilityBenefit As GalraNo.Epm.Components.UI.MITAREXLabel
 	Friend WithEvents lblFinancialInfo As GalraNo.Epm.Components.UI.MITAREXLabel
-	Friend WithEvents ctlHelpEligibility As GalraNo.Epm.Components.UI.NGEPMHelp
-	Friend WithEvents ctlHelpFinancial As GalraNo.Epm.Components.UI.NGEPMHelp
+	Friend WithEvents ctlHelpEligibility As GalraNo.Epm.Components.UI.TALBETRAHelp
+	Friend WithEvents ctlHelpFinancial As GalraNo.Epm.Components.UI.TALBETRAHelp
 	Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
 	Friend WithEvents opt_RefAddress As System.Windows.Forms.RadioButton
 	Friend WithEvents opt_MainAddress As System.Windows.Forms.RadioButton

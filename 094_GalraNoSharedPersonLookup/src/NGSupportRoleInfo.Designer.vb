@@ -192,7 +192,7 @@ Partial Class NGSupportRoleInfo
         Me.cboAddressType.BulkUpdate = False
         Me.cboAddressType.CalledFromTasking = False
         Me.cboAddressType.CheckList = False
-        Me.cboAddressType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngDropDownList
+        Me.cboAddressType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboAddressType.GrandeItemList = False
         Me.cboAddressType.Indented = False
         Me.cboAddressType.Location = New System.Drawing.Point(212, 64)
@@ -220,7 +220,7 @@ Partial Class NGSupportRoleInfo
         Me.cboRelationship.BulkUpdate = False
         Me.cboRelationship.CalledFromTasking = False
         Me.cboRelationship.CheckList = False
-        Me.cboRelationship.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngDropDownList
+        Me.cboRelationship.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboRelationship.GrandeItemList = False
         Me.cboRelationship.Indented = False
         Me.cboRelationship.Location = New System.Drawing.Point(313, 64)
@@ -239,7 +239,7 @@ Partial Class NGSupportRoleInfo
         Me.cboSupportRole.BulkUpdate = False
         Me.cboSupportRole.CalledFromTasking = False
         Me.cboSupportRole.CheckList = True
-        Me.cboSupportRole.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngDropDownList
+        Me.cboSupportRole.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboSupportRole.GrandeItemList = False
         Me.cboSupportRole.Indented = False
         Me.cboSupportRole.Location = New System.Drawing.Point(313, 105)
@@ -284,7 +284,7 @@ Partial Class NGSupportRoleInfo
         Me._cboState_0.BulkUpdate = False
         Me._cboState_0.CalledFromTasking = False
         Me._cboState_0.CheckList = False
-        Me._cboState_0.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngDropDownList
+        Me._cboState_0.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me._cboState_0.GrandeItemList = False
         Me._cboState_0.Indented = False
         Me._cboState_0.Location = New System.Drawing.Point(136, 105)
@@ -367,7 +367,7 @@ Partial Class NGSupportRoleInfo
         Me._cboCountry_0.BulkUpdate = False
         Me._cboCountry_0.CalledFromTasking = False
         Me._cboCountry_0.CheckList = False
-        Me._cboCountry_0.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngDropDownList
+        Me._cboCountry_0.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me._cboCountry_0.Enabled = False
         Me._cboCountry_0.GrandeItemList = False
         Me._cboCountry_0.Indented = False
@@ -388,7 +388,7 @@ Partial Class NGSupportRoleInfo
         Me._cboCounty_0.BulkUpdate = False
         Me._cboCounty_0.CalledFromTasking = False
         Me._cboCounty_0.CheckList = False
-        Me._cboCounty_0.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngDropDownList
+        Me._cboCounty_0.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me._cboCounty_0.Enabled = False
         Me._cboCounty_0.GrandeItemList = False
         Me._cboCounty_0.Indented = False

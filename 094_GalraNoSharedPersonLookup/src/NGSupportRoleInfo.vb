@@ -162,11 +162,11 @@ Partial Public Class NGSupportRoleInfo
                     iCol = iCol + 1
                     aiSaveText(iCol) = cboRelationship
                     .set_CodeListFile(iCol, "ct_relation")
-                    .set_CodeListFileFormat(iCol, GalraNo.Epm.Components.Odbc.TransTypeFormat.TEXTBASE_TYPE)
+                    .set_CodeListFileFormat(iCol, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
                     iCol = iCol + 1
                     aiSaveText(iCol) = cboSupportRole
                     .set_CodeListFile(iCol, "ct_support_role") ' NonEntity code list
-                    .set_CodeListFileFormat(iCol, GalraNo.Epm.Components.Odbc.TransTypeFormat.TEXTBASE_TYPE)
+                    .set_CodeListFileFormat(iCol, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
                     iCol = iCol + 1
                     aiSaveText(iCol) = txtContactPhone(0) 'home
                     iCol = iCol + 1
@@ -217,7 +217,7 @@ Partial Public Class NGSupportRoleInfo
                     asTrans(17) = txtContactPhone(2) 'cell
                     asTrans(18) = txtContactComment(2)
 
-                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.DATE_TYPE)
+                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
 
                 End With
                 gcMisc.Process(gcODBC.DBTransSingle(asTrans, cTrans, Nothing))
@@ -315,7 +315,7 @@ Partial Public Class NGSupportRoleInfo
                     asTrans(16) = txtContactComment(1)
                     asTrans(17) = txtContactPhone(2) 'cell
                     asTrans(18) = txtContactComment(2)
-                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.DATE_TYPE)
+                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
                     .set_FormatCol(5, GalraNo.Epm.Components.Odbc.TransTypeFormat.STP_CT_ADDRESS_TYPE)
                     .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.ngSIGTIMESTAMP_TZ
                 End With
@@ -399,7 +399,7 @@ Partial Public Class NGSupportRoleInfo
                     asTrans(16) = txtContactComment(1)
                     asTrans(17) = txtContactPhone(2) 'cell
                     asTrans(18) = txtContactComment(2)
-                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.DATE_TYPE)
+                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
                     .set_FormatCol(11, GalraNo.Epm.Components.Odbc.TransTypeFormat.STP_CT_ADDRESS_TYPE)
                     .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.ngSIGTIMESTAMP_TZ
                     .GenSQL = -1
@@ -476,7 +476,7 @@ Partial Public Class NGSupportRoleInfo
                     asTrans(16) = txtContactPhone(2) 'cell
                     asTrans(17) = txtContactComment(2)
 
-                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.DATE_TYPE)
+                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
                 End With
                 gcMisc.Process(gcODBC.DBTransSingle(asTrans, cTrans, Nothing))
 
@@ -678,7 +678,7 @@ ExitSub:
     Private Sub cboState_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboState.ClickEvent
         Dim Index As Short = cboState.GetIndex(eventSender)
         If mbLoading Then Exit Sub
-        gcEventsSettings.UseObject(cboState.Item(Index), GalraNo.Epm.Components.EventSettings.EventAction.ngClick, Nothing)
+        gcEventsSettings.UseObject(cboState.Item(Index), GalraNo.Epm.Components.EventSettings.EventAction.ngEAClickCombo, Nothing)
         mbDirty = True
 
     End Sub
@@ -686,7 +686,7 @@ ExitSub:
     Private Sub cboState_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboState.KeyDownEvent
         Dim Index As Short = cboState.GetIndex(eventSender)
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventsSettings.UseObject(cboState.Item(Index), GalraNo.Epm.Components.EventSettings.EventAction.ngKeyDown, Nothing)
+            gcEventsSettings.UseObject(cboState.Item(Index), GalraNo.Epm.Components.EventSettings.EventAction.ngEADownArrowCombo, Nothing)
         End If
     End Sub
 
@@ -786,11 +786,11 @@ ExitSub:
 
     Private Sub txtContactPhone_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtContactPhone.Enter
         Dim Index As Short = txtContactPhone.GetIndex(eventSender)
-        gcEventsSettings.UseObject(txtContactPhone.Item(Index), GalraNo.Epm.Components.EventSettings.EventAction.ngGotFocus, Nothing)
+        gcEventsSettings.UseObject(txtContactPhone.Item(Index), GalraNo.Epm.Components.EventSettings.EventAction.ngEAGotFocusPhone, Nothing)
     End Sub
     Private Sub txtContactPhone_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtContactPhone.Leave
         Dim Index As Short = txtContactPhone.GetIndex(eventSender)
-        gcEventsSettings.UseObject(txtContactPhone.Item(Index), GalraNo.Epm.Components.EventSettings.EventAction.ngLostFocus, Nothing)
+        gcEventsSettings.UseObject(txtContactPhone.Item(Index), GalraNo.Epm.Components.EventSettings.EventAction.ngEALostFocusPhone, Nothing)
     End Sub
 
     Private Sub _txtContactExt_0_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _txtContactExt_0.TextChanged

@@ -121,6 +121,15 @@ Public Enum ViewByDefaultValues
     ngViewByPreferredProvider
     ngViewByPrimaryCareProvider
     ngViewByDefaultLocation
+    ngViewByReferringProvider
+    ngViewByRenderingProvider
+    ngViewByRenderingSpecialty
+    ngViewByReferringOrganization
+    ngViewByRenderingOrganization
+    ngViewByLocation
+    ngViewByEnteredByProvider
+    ngViewByAccount
+    ngViewByNotEnrolled
 End Enum
 Public Enum EmployerSearchMode
     ngEmployerSearchUndefined

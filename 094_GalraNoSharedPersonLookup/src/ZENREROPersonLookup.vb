@@ -57,7 +57,7 @@ Public Class ZENREROPersonLookup
 #Region " Search Mode Declarations "
 
     Dim meMode As SearchMode
-    Dim meStatus As LookupSearchStatus = LookupSearchStatus.CancelledOut
+    Dim meStatus As LookupSearchStatus = LookupSearchStatus.ngLookupStatusCancelled
 
 #End Region
 
@@ -1509,7 +1509,7 @@ PROC_ERR:
         mbAddModifyPerson = True
         mbAddModifyPatient = True
         glMainApphWnd = 0
-        meStatus = LookupSearchStatus.CancelledOut
+        meStatus = LookupSearchStatus.ngLookupStatusCancelled
         geSourceForm = SourceCallingForm.NoForm
         geViewBy = ViewByDefaultValues.ngViewByUndefined
         gsViewByProvider = vbNullString
@@ -1550,7 +1550,7 @@ PROC_ERR:
             .Where = "where person_id = '" & Replace(sPersonID, "'", "''") & "'"
             ' The Age format makes the query return the age rather than the raw date. The result
             ' array is indexed from 1.
-            .FormatCol(1) = TransTypeFormat.Age
+            .FormatCol(1) = TransTypeFormat.mmFormatAge
         End With
         iRetVal = gcMisc.Process(gcODBC.DBLoadArray(tt, asResult, Nothing, lRowCount, Nothing))
         If lRowCount > 0 Then
@@ -1759,9 +1759,9 @@ PROC_ERR:
         With vfrmEmployerLookup
             Select Case meMode
                 Case SearchMode.ngSearchEmployerEncGuar
-                    .Mode = EmployerLookupSearchMode.EncGuarEmployerSearch
+                    .Mode = EmployerLookupSearchMode.ngEmployerLookupSearchEncGuar
                 Case SearchMode.ngSearchEmployerGuar
-                    .Mode = EmployerLookupSearchMode.ChartGuarEmployerSearch
+                    .Mode = EmployerLookupSearchMode.ngEmployerLookupSearchChartGuar
                 Case Else
                     .Mode = EmployerLookupSearchMode.UpdateMode
             End Select
@@ -1866,7 +1866,7 @@ PROC_ERR:
             'Added 6.4.5.92 To check in person is already exists in EMPI we should create person and patient link
             'or if they add update a person there is not any patients
 
-            If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.MPIEXTERNAL Then
+            If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal Then
                 ' In external MPI mode with QRF, the person and patient are synchronised from the
                 ' external index before the form opens. This only happens when the person already
                 ' has an external ID.
@@ -2339,7 +2339,7 @@ PROC_ERR:
 
         ' The method returns quietly unless the MPI is external, QRF is enabled and a person ID is
         ' given.
-        If gcEMPI.MPIMode <> NGCEMPI.ngMPIMode.MPIEXTERNAL Then 'we are not in external MPI mode - no need to continue
+        If gcEMPI.MPIMode <> NGCEMPI.ngMPIMode.ngMPIModeExternal Then 'we are not in external MPI mode - no need to continue
             GoTo PROC_EXIT
         End If
         If gcEMPI.UseQrfInd <> "Y" Then 'UseQrfInd field is not set to Y - no need to continue
@@ -2403,7 +2403,7 @@ PROC_ERR:
                 .LastName = gcPerson.LastName
                 .Gender = gcPerson.Sex
                 ' The birth date is sent as a date only.
-                .DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.DateOnly, True)
+                .DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.mmFormatDate, True)
                 .SSN = gcPerson.SSN
                 .Address1 = gcPerson.Address1
                 .Address2 = gcPerson.Address2

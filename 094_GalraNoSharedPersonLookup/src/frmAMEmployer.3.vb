@@ -136,13 +136,13 @@ Partial Friend Class frmAMEmployer
                                 .Vars(5) = mtSecAddress.sState
                                 .Vars(6) = mtSecAddress.sZip
                                 .Vars(7) = mtSecAddress.sCountry
-                                .VarFormat(7) = TransTypeFormat.ngString
+                                .VarFormat(7) = TransTypeFormat.mmFormatText
                                 .Vars(8) = mtSecAddress.sCounty
-                                .VarFormat(8) = TransTypeFormat.ngString
+                                .VarFormat(8) = TransTypeFormat.mmFormatText
                                 ' FormatCol 7 and 8 are country_id and county_id in Columns, sent
                                 ' as strings.
-                                .FormatCol(7) = TransTypeFormat.ngString
-                                .FormatCol(8) = TransTypeFormat.ngString
+                                .FormatCol(7) = TransTypeFormat.mmFormatText
+                                .FormatCol(8) = TransTypeFormat.mmFormatText
                                 .Signature = SignatureFormat.ngWithFormats
                             End With
                         End If
@@ -225,7 +225,7 @@ Partial Friend Class frmAMEmployer
                             moTrans(29) = txtWorkPhone
                             moTrans(30) = txtWorkPhoneExt
                             moTrans(31) = txtRetiredDt
-                            mcTrans.FormatCol(31) = TransTypeFormat.ngShortDate
+                            mcTrans.FormatCol(31) = TransTypeFormat.mmFormatDate
                             moTrans(32) = chkPrimaryInd
 
                         End If
@@ -292,12 +292,12 @@ Partial Friend Class frmAMEmployer
             .Vars(4) = mtSecAddress.sState
             .Vars(5) = mtSecAddress.sZip
             .Vars(6) = mtSecAddress.sCountry
-            .VarFormat(6) = TransTypeFormat.ngString
+            .VarFormat(6) = TransTypeFormat.mmFormatText
             .Vars(7) = mtSecAddress.sCounty
-            .VarFormat(7) = TransTypeFormat.ngString
+            .VarFormat(7) = TransTypeFormat.mmFormatText
             ' FormatCol 7 and 8 are country_id and county_id in Columns, not the Vars.
-            .FormatCol(7) = TransTypeFormat.ngString
-            .FormatCol(8) = TransTypeFormat.ngString
+            .FormatCol(7) = TransTypeFormat.mmFormatText
+            .FormatCol(8) = TransTypeFormat.mmFormatText
             .Signature = SignatureFormat.ngWithFormats
         End With
     End Sub

@@ -312,7 +312,7 @@ Cleanup: 'Free the class and exit this procedure.
 			.OrderBy = "order by external_rec_id"
 			' Counting columns from 1, column 6 is create_timestamp. Adding or reordering columns
 			' in .Columns means moving this index to match.
-			.FormatCol(6) = Epm.Components.Odbc.TransTypeFormat.ngeDateAndTime
+			.FormatCol(6) = Epm.Components.Odbc.TransTypeFormat.MMFormatDateTime
 		End With
 		lstExternal.ScrollBars = GalraNo.Epm.Components.ListBox.ListBoxScrollBarConstants.sbBoth
 

@@ -43,15 +43,15 @@ Partial Friend Class frmAMEmployer
 		
 		With macTransTS(1).Procedure
 			.ProcedureName = "ng_add_person_employer"
-			.AddParmVar("pi_person_id", msPersonID, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
+			.AddParmVar("pi_person_id", msPersonID, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 			.AddParmVar("pi_created_by", gcMisc.User, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGUser)
-			.AddParmVar("pi_employer_id", msEmployerID, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
+			.AddParmVar("pi_employer_id", msEmployerID, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 			.AddParmObject("pi_occupation", cboOccupation, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGMemo)
-			.AddParmObject("pi_phone", txtWorkPhone, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
-			.AddParmObject("pi_extension", txtWorkPhoneExt, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
-			.AddParmObject("pi_emp_status", cboEmpStatus, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
+			.AddParmObject("pi_phone", txtWorkPhone, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+			.AddParmObject("pi_extension", txtWorkPhoneExt, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+			.AddParmObject("pi_emp_status", cboEmpStatus, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 			.AddParmObject("pi_retire_date", txtRetiredDt, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGDate)
-			.AddParmObject("pi_primary_ind", chkPrimaryInd, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
+			.AddParmObject("pi_primary_ind", chkPrimaryInd, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 		End With
 		
 		iReply = gcMisc.Process(gcODBC.DBExecManyTS(macTransTS, False, False))
@@ -112,15 +112,15 @@ Err_:
 		
 		With macTransTS(1).Procedure
 			.ProcedureName = "ng_update_person_employer"
-			.AddParmVar("pi_person_id", msPersonID, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
+			.AddParmVar("pi_person_id", msPersonID, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 			.AddParmVar("pi_modified_by", gcMisc.User, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGUser)
-			.AddParmVar("pi_employer_id", msEmployerID, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
+			.AddParmVar("pi_employer_id", msEmployerID, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 			.AddParmObject("pi_occupation", cboOccupation, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGMemo)
-			.AddParmObject("pi_phone", txtWorkPhone, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
-			.AddParmObject("pi_extension", txtWorkPhoneExt, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
-			.AddParmObject("pi_emp_status", cboEmpStatus, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
+			.AddParmObject("pi_phone", txtWorkPhone, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+			.AddParmObject("pi_extension", txtWorkPhoneExt, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+			.AddParmObject("pi_emp_status", cboEmpStatus, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 			.AddParmObject("pi_retire_date", txtRetiredDt, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGDate)
-			.AddParmObject("pi_primary_ind", chkPrimaryInd, GalraNo.Epm.Components.Odbc.TransTypeFormat.NGString)
+			.AddParmObject("pi_primary_ind", chkPrimaryInd, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
 		End With
 		
 		iReply = gcMisc.Process(gcODBC.DBExecManyTS(macTransTS, False, False))

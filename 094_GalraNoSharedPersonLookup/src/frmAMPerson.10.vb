@@ -126,10 +126,10 @@ Partial Friend Class frmAMPerson
             ' po_result_message are read back from this same slot after execution.
             .ProcedureName = "ng_update_person"
             .AddParmVar("pi_person_id", msPersonID, TransTypeFormat.ngTTNone)
-            .AddParmObject("pi_last_name", txtLast, TransTypeFormat.ngTTString9)
-            .AddParmObject("pi_first_name", txtFirst, TransTypeFormat.ngTTString9)
-            .AddParmObject("pi_middle_name", txtMiddle, TransTypeFormat.ngTTString9)
-            .AddParmObject("pi_prior_last_name", txtPrev, TransTypeFormat.ngTTString9)
+            .AddParmObject("pi_last_name", txtLast, TransTypeFormat.mmFormatText)
+            .AddParmObject("pi_first_name", txtFirst, TransTypeFormat.mmFormatText)
+            .AddParmObject("pi_middle_name", txtMiddle, TransTypeFormat.mmFormatText)
+            .AddParmObject("pi_prior_last_name", txtPrev, TransTypeFormat.mmFormatText)
             .AddParmObject("pi_address_line_1", txtAddress1(0))
             .AddParmObject("pi_address_line_2", txtAddress2(0))
             .AddParmObject("pi_city", txtCity(0))
@@ -247,12 +247,12 @@ Partial Friend Class frmAMPerson
             .AddParmObject("pi_int_home_phone", txtIntHomePhone)
             .AddParmObject("pi_int_work_phone", txtIntWorkPhone)
             .AddParmObject("pi_int_zip", txtIntZip)
-            .AddParmObject("pi_date_of_birth", txtBirthDate, TransTypeFormat.ngTTDate)
+            .AddParmObject("pi_date_of_birth", txtBirthDate, TransTypeFormat.mmFormatDate)
             .AddParmObject("pi_sex", cboSex)
             .AddParmObject("pi_ssn", txtSSN)
             .AddParmObject("pi_marital_status", cboMrtlStat)
             .AddParmObject("pi_expired_ind", chkExpired)
-            .AddParmObject("pi_expired_date", txtExpDate, TransTypeFormat.ngTTDate)
+            .AddParmObject("pi_expired_date", txtExpDate, TransTypeFormat.mmFormatDate)
             .AddParmObject("pi_smoker_ind", chkSmoker)
             .AddParmObject("pi_veteran_ind", chkVet)
             ' Contact-method flags are sent only when the TurnOnEmail practice preference is
@@ -388,8 +388,8 @@ Partial Friend Class frmAMPerson
             .AddParmVar("pi_sec_address_type", cboSecAddressType.Text)
             .AddParmObject("pi_address_type_id", cboAddressType)
             .AddParmObject("pi_sec_address_type_id", cboSecAddressType)
-            .AddParmVar("pi_user_id", gcMisc.User, TransTypeFormat.ngTTNumber9)
-            .AddParmVar("pi_modify_timestamp_tz", ldLocalTimeOffsetMin, TransTypeFormat.ngTTNumber9)
+            .AddParmVar("pi_user_id", gcMisc.User, TransTypeFormat.mmFormatInt)
+            .AddParmVar("pi_modify_timestamp_tz", ldLocalTimeOffsetMin, TransTypeFormat.mmFormatInt)
             .AddParmVar("pi_primarycare_prov_id", msPrimaryCare)
             .AddParmVar("pi_primarycare_prov_name", txtPCP.Text)
             .AddParmVar("pi_primary_dental_prov_id", msPrimaryDental)
@@ -503,7 +503,7 @@ Partial Friend Class frmAMPerson
                         .Table = "patient"
                         .Columns = "default_location_id"
                         .Where = "where practice_id = '" & gcMisc.PracticeID & "' and person_id = '" & msPersonID & "'"
-                        .FormatCol(1) = TransTypeFormat.ngTTString9
+                        .FormatCol(1) = TransTypeFormat.mmFormatText
                     End With
                     moTrans(1) = cboImmuneHomeLocation
                     liRetVal = gcMisc.Process(gcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -524,10 +524,10 @@ Partial Friend Class frmAMPerson
                         .Where = "where practice_id = '" & gcMisc.PracticeID & "' and person_id = '" & msPersonID & "'"
                         .Signature = SignatureFormat.ngTTSignature
                         .Vars(1) = msHOHID
-                        .VarFormat(1) = TransTypeFormat.ngTTString9
-                        .FormatCol(2) = TransTypeFormat.ngTTDate
-                        .FormatCol(3) = TransTypeFormat.ngTTDate
-                        .FormatCol(4) = TransTypeFormat.ngTTString9
+                        .VarFormat(1) = TransTypeFormat.mmFormatText
+                        .FormatCol(2) = TransTypeFormat.mmFormatDate
+                        .FormatCol(3) = TransTypeFormat.mmFormatDate
+                        .FormatCol(4) = TransTypeFormat.mmFormatText
                     End With
 
                     'common ts transaction column variables
@@ -563,31 +563,31 @@ Partial Friend Class frmAMPerson
                         If CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ActivateMultipleEthnicitiesForChart, False)) Then
                             liColID += 1
                             .Columns = .Columns & ", ethnicity_id "
-                            .FormatCol(liColID) = TransTypeFormat.ngTTString9
+                            .FormatCol(liColID) = TransTypeFormat.mmFormatText
                             moTrans(liColID) = cboUDS(6) 'ethnicity
                             ibc += 1
                             .VarColumns = .VarColumns & ", ethnicity "
-                            .VarFormat(ibc) = TransTypeFormat.ngTTString9
+                            .VarFormat(ibc) = TransTypeFormat.mmFormatText
                             .Vars(ibc) = cboUDS(6).Text
                         End If
 
                         .Where = "where person_id = '" & msPersonID & "'"
                         .Signature = SignatureFormat.ngTTSignature
-                        .FormatCol(1) = TransTypeFormat.ngTTString9
-                        .FormatCol(2) = TransTypeFormat.ngTTString9
-                        .FormatCol(3) = TransTypeFormat.ngTTString9
-                        .FormatCol(4) = TransTypeFormat.ngTTString9
-                        .FormatCol(5) = TransTypeFormat.ngTTString9
-                        .FormatCol(6) = TransTypeFormat.ngTTString9
-                        .FormatCol(7) = TransTypeFormat.ngTTString9
-                        .FormatCol(8) = TransTypeFormat.ngTTString9
-                        .FormatCol(9) = TransTypeFormat.ngTTString9
-                        .FormatCol(10) = TransTypeFormat.ngTTString9
-                        .FormatCol(11) = TransTypeFormat.ngTTString9
-                        .FormatCol(12) = TransTypeFormat.ngTTString9
-                        .FormatCol(13) = TransTypeFormat.ngTTString9
-                        .FormatCol(14) = TransTypeFormat.ngTTDate
-                        .VarFormat(1) = TransTypeFormat.ngTTString9
+                        .FormatCol(1) = TransTypeFormat.mmFormatText
+                        .FormatCol(2) = TransTypeFormat.mmFormatText
+                        .FormatCol(3) = TransTypeFormat.mmFormatText
+                        .FormatCol(4) = TransTypeFormat.mmFormatText
+                        .FormatCol(5) = TransTypeFormat.mmFormatText
+                        .FormatCol(6) = TransTypeFormat.mmFormatText
+                        .FormatCol(7) = TransTypeFormat.mmFormatText
+                        .FormatCol(8) = TransTypeFormat.mmFormatText
+                        .FormatCol(9) = TransTypeFormat.mmFormatText
+                        .FormatCol(10) = TransTypeFormat.mmFormatText
+                        .FormatCol(11) = TransTypeFormat.mmFormatText
+                        .FormatCol(12) = TransTypeFormat.mmFormatText
+                        .FormatCol(13) = TransTypeFormat.mmFormatText
+                        .FormatCol(14) = TransTypeFormat.mmFormatDate
+                        .VarFormat(1) = TransTypeFormat.mmFormatText
                         'BT-1239: Updated the value holding Search box of UDS tab of Update Person window to store in Person table.
                         If txtSearchUDS.Text <> Nothing And chkSelfPay.CheckState = CheckState.Unchecked Then
                             ' The coverage id is the first column of the selected search row.
@@ -743,7 +743,7 @@ Partial Friend Class frmAMPerson
                             .Table = "patient"
                             .Columns = "default_location_id"
                             .Where = "where practice_id = '" & gcMisc.PracticeID & "' and person_id = '" & msPersonID & "'"
-                            .FormatCol(1) = TransTypeFormat.ngTTString9
+                            .FormatCol(1) = TransTypeFormat.mmFormatText
                         End With
                         moTrans(1) = cboImmuneHomeLocation
                         liRetVal = gcMisc.Process(gcODBC.DBTransSingle(moTrans, mcTrans, Nothing))

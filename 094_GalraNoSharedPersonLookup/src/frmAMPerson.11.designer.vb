@@ -68,7 +68,7 @@ Partial Friend Class frmAMPerson
         Me.lstSelectRaceOrder.AutoKeySearch = False
         Me.lstSelectRaceOrder.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstSelectRaceOrder.CellEditLimit = 0
-        Me.lstSelectRaceOrder.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharMode
+        Me.lstSelectRaceOrder.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
         Me.lstSelectRaceOrder.HotTracking = False
         Me.lstSelectRaceOrder.IgnoreSearchEvents = False
         Me.lstSelectRaceOrder.IsSizing = False
@@ -82,7 +82,7 @@ Partial Friend Class frmAMPerson
         Me.lstSelectRaceOrder.UseManualScrolls = False
         Me.ctlHelpPatientStatusDesignation.HelpText = Nothing
         Me.ctlHelpPatientStatusDesignation.Location = New System.Drawing.Point(42, 295)
-        Me.ctlHelpPatientStatusDesignation.Mode = GalraNo.Epm.Components.UI.NGEPMHelp.Modes.One
+        Me.ctlHelpPatientStatusDesignation.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.Modes.One
         Me.ctlHelpPatientStatusDesignation.Name = "ctlHelpPatientStatusDesignation"
         Me.ctlHelpPatientStatusDesignation.Size = New System.Drawing.Size(588, 64)
         Me.ctlHelpPatientStatusDesignation.TabIndex = 231
@@ -120,7 +120,7 @@ Partial Friend Class frmAMPerson
         Me.lstPatStatusDesignation.AutoKeySearch = False
         Me.lstPatStatusDesignation.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lstPatStatusDesignation.CellEditLimit = -1
-        Me.lstPatStatusDesignation.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharMode
+        Me.lstPatStatusDesignation.CharMode = GalraNo.Epm.Components.ListBox.MITAREXListBox.CharModes.AllCharacters
         Me.lstPatStatusDesignation.HotTracking = False
         Me.lstPatStatusDesignation.IgnoreSearchEvents = False
         Me.lstPatStatusDesignation.IsSizing = False

@@ -275,7 +275,7 @@ Partial Class frmAMPerson
 		lstPatProv.Location = New System.Drawing.Point(34, 8)
 		lstPatProv.Name = "lstPatProv"
 		lstPatProv.Parent = _vsView_3
-		lstPatProv.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.NGVALeft
+		lstPatProv.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
 		lstPatProv.ScrollTips = False
 		lstPatProv.Size = New System.Drawing.Size(602, 356)
 		lstPatProv.TabIndex = 47
@@ -369,7 +369,7 @@ Partial Class frmAMPerson
 		Me.cboNotice.BulkUpdate = False
 		Me.cboNotice.CalledFromTasking = False
 		Me.cboNotice.CheckList = False
-		Me.cboNotice.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ngCbxDropdownList
+		Me.cboNotice.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
 		Me.cboNotice.GrandeItemList = False
 		Me.cboNotice.Indented = False
 		Me.cboNotice.Location = New System.Drawing.Point(8, 114)
@@ -454,7 +454,7 @@ Partial Class frmAMPerson
 		lstEmployers.Location = New System.Drawing.Point(34, 8)
 		lstEmployers.Name = "lstEmployers"
 		lstEmployers.Parent = _vsView_5
-		lstEmployers.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.NGVALeft
+		lstEmployers.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
 		lstEmployers.ScrollTips = False
 		lstEmployers.Size = New System.Drawing.Size(602, 356)
 		lstEmployers.TabIndex = 110
@@ -615,7 +615,7 @@ Partial Class frmAMPerson
 		lstRelations.Location = New System.Drawing.Point(33, 18)
 		lstRelations.Name = "lstRelations"
 		lstRelations.Parent = grpRelationshipInfo
-		lstRelations.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.NGVALeft
+		lstRelations.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
 		lstRelations.ScrollTips = False
 		lstRelations.Size = New System.Drawing.Size(598, 102)
 		lstRelations.TabIndex = 118
@@ -679,7 +679,7 @@ Partial Class frmAMPerson
 		lstSupportRoleInfo.Location = New System.Drawing.Point(34, 216)
 		lstSupportRoleInfo.Name = "lstSupportRoleInfo"
 		lstSupportRoleInfo.Parent = _vsView_6
-		lstSupportRoleInfo.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.NGVALeft
+		lstSupportRoleInfo.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
 		lstSupportRoleInfo.ScrollTips = False
 		lstSupportRoleInfo.Size = New System.Drawing.Size(602, 101)
 		lstSupportRoleInfo.TabIndex = 121

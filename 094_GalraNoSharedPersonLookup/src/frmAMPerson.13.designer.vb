@@ -286,7 +286,7 @@ Partial Class frmAMPerson
         '
         Me.ctlHelpUDS.HelpText = Nothing
         Me.ctlHelpUDS.Location = New System.Drawing.Point(519, 174)
-        Me.ctlHelpUDS.Mode = GalraNo.Epm.Components.UI.NGEPMHelpMode.NONE
+        Me.ctlHelpUDS.Mode = GalraNo.Epm.Components.UI.TALBETRAHelpMode.NONE
         Me.ctlHelpUDS.Name = "ctlHelpUDS"
         Me.ctlHelpUDS.Size = New System.Drawing.Size(122, 196)
         Me.ctlHelpUDS.TabIndex = 230
@@ -403,7 +403,7 @@ Partial Class frmAMPerson
         Me.lstFamilyInfo.Location = New System.Drawing.Point(32, 19)
         Me.lstFamilyInfo.Name = "lstFamilyInfo"
         Me.lstFamilyInfo.Parent = Me._fraUDS_1
-        Me.lstFamilyInfo.RowColTextStyle = Epm.Components.ListBox.AlignConstants.LeftAlign
+        Me.lstFamilyInfo.RowColTextStyle = Epm.Components.ListBox.AlignConstants.Left
         Me.lstFamilyInfo.ScrollTips = False
         Me.lstFamilyInfo.Size = New System.Drawing.Size(464, 65)
         Me.lstFamilyInfo.TabIndex = 231
@@ -440,7 +440,7 @@ Partial Class frmAMPerson
         Me.lstSlidingFees.Location = New System.Drawing.Point(32, 16)
         Me.lstSlidingFees.Name = "lstSlidingFees"
         Me.lstSlidingFees.Parent = Me._fraUDS_0
-        Me.lstSlidingFees.RowColTextStyle = Epm.Components.ListBox.AlignConstants.LeftAlign
+        Me.lstSlidingFees.RowColTextStyle = Epm.Components.ListBox.AlignConstants.Left
         Me.lstSlidingFees.ScrollTips = False
         Me.lstSlidingFees.Size = New System.Drawing.Size(431, 59)
         Me.lstSlidingFees.TabIndex = 226

@@ -503,7 +503,7 @@ Partial Class frmAMPerson
         Me.MitarexComboEx1.BulkUpdate = False
         Me.MitarexComboEx1.CalledFromTasking = False
         Me.MitarexComboEx1.CheckList = False
-        Me.MitarexComboEx1.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDown
+        Me.MitarexComboEx1.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownCombo
         Me.MitarexComboEx1.GrandeItemList = False
         Me.MitarexComboEx1.Indented = False
         Me.MitarexComboEx1.Location = New System.Drawing.Point(228, 204)

@@ -594,7 +594,7 @@ Partial Friend Class frmAMPerson
                     End If
 
                     .CodeListFile(1) = "ml_race"
-                    .CodeListFileFormat(1) = TransTypeFormat.ngInteger
+                    .CodeListFileFormat(1) = TransTypeFormat.mmFormatInt
 
                 End With
                 liReturn = gcMisc.Process(gcODBC.DBLoadArray(mcTrans, lsRaces, liRaceColCount, liRaceRowCount, Nothing))

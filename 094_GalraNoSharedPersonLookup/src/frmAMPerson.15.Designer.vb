@@ -2,8 +2,8 @@ Partial Class frmAMPerson
 	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 #Region "Windows Form Designer generated code "
 	Public WithEvents chkEnterpriseChart As System.Windows.Forms.CheckBox
-	Friend WithEvents ctlHelpPrivacy As GalraNo.Epm.Components.UI.NGEPMHelp
-	Friend WithEvents ctlHelpUDS As GalraNo.Epm.Components.UI.NGEPMHelp
+	Friend WithEvents ctlHelpPrivacy As GalraNo.Epm.Components.UI.TALBETRAHelp
+	Friend WithEvents ctlHelpUDS As GalraNo.Epm.Components.UI.TALBETRAHelp
 	Friend WithEvents chkConsentToTreat As System.Windows.Forms.CheckBox
 	Public WithEvents _cboUDS_5 As GalraNo.Epm.Components.UI.MITAREXComboEx
 	Public WithEvents _cboUDS_6 As GalraNo.Epm.Components.UI.MITAREXComboEx

@@ -49,7 +49,7 @@ Friend Partial Class frmAMPerson
 	Friend WithEvents lstSupportRoleInfo As GalraNo.Epm.Components.ListBox.MITAREXListBox
 	Friend WithEvents lblSupportRoleInfo As System.Windows.Forms.Label
 	Friend WithEvents _cmdMenu_6 As GalraNo.Epm.Components.UI.MITAREXFpBtn
-	Friend WithEvents ctlHelpSupportRoles As GalraNo.Epm.Components.UI.NGEPMHelp
+	Friend WithEvents ctlHelpSupportRoles As GalraNo.Epm.Components.UI.TALBETRAHelp
 	Friend WithEvents gbSupportRoles As System.Windows.Forms.GroupBox
     Friend WithEvents gbPrivacy As System.Windows.Forms.GroupBox
     Friend WithEvents cmdConsent As System.Windows.Forms.Button

@@ -34,15 +34,15 @@ Partial Class frmAMPerson
         'But at the same time avoid modificaiton to the data.
 
         If Not gcSecurity.CheckOperation(PermPosOperation.Modify) Then
-            cboRace.ComboStyle = MITAREXComboEx.NGComboBoxStyle.ngcboDropDownList
-            cboLang.ComboStyle = MITAREXComboEx.NGComboBoxStyle.ngcboDropDownList
-            cboReligion.ComboStyle = MITAREXComboEx.NGComboBoxStyle.ngcboDropDownList
-            cboChurch.ComboStyle = MITAREXComboEx.NGComboBoxStyle.ngcboDropDownList
-            cboEthnicity.ComboStyle = MITAREXComboEx.NGComboBoxStyle.ngcboDropDownList
-            cboAddressType.ComboStyle = MITAREXComboEx.NGComboBoxStyle.ngcboDropDownList
-            cboSecAddressType.ComboStyle = MITAREXComboEx.NGComboBoxStyle.ngcboDropDownList
-            cboPrefix.ComboStyle = MITAREXComboEx.NGComboBoxStyle.ngcboDropDownList
-            cboSuffix.ComboStyle = MITAREXComboEx.NGComboBoxStyle.ngcboDropDownList
+            cboRace.ComboStyle = MITAREXComboEx.NGComboBoxStyle.DropDownList
+            cboLang.ComboStyle = MITAREXComboEx.NGComboBoxStyle.DropDownList
+            cboReligion.ComboStyle = MITAREXComboEx.NGComboBoxStyle.DropDownList
+            cboChurch.ComboStyle = MITAREXComboEx.NGComboBoxStyle.DropDownList
+            cboEthnicity.ComboStyle = MITAREXComboEx.NGComboBoxStyle.DropDownList
+            cboAddressType.ComboStyle = MITAREXComboEx.NGComboBoxStyle.DropDownList
+            cboSecAddressType.ComboStyle = MITAREXComboEx.NGComboBoxStyle.DropDownList
+            cboPrefix.ComboStyle = MITAREXComboEx.NGComboBoxStyle.DropDownList
+            cboSuffix.ComboStyle = MITAREXComboEx.NGComboBoxStyle.DropDownList
         End If
 
         With mcTrans

@@ -36,7 +36,7 @@ Partial Friend Class frmAMPerson
             If oCaller Is Nothing Then
                 iQuery = .PopupMenu(Popupmenutype:=2)
             Else
-                iQuery = .PopupMenu(Popupmenutype:=2, ControlName:=oCaller)
+                iQuery = .PopupMenu(Popupmenutype:=2, oControl:=oCaller)
             End If
         End With
         oPatProvMenu.Destroy()
@@ -218,7 +218,7 @@ ErrorHandler:
             If oCaller Is Nothing Then
                 iQuery = .PopupMenu(Popupmenutype:=2)
             Else
-                iQuery = .PopupMenu(Popupmenutype:=2, ControlName:=oCaller)
+                iQuery = .PopupMenu(Popupmenutype:=2, oControl:=oCaller)
             End If
         End With
         oPatStatusDesignationMenu.Destroy()

@@ -208,7 +208,7 @@ ErrHandler:
             Exit Sub
         End If
 
-        txtAge.Text = gcODBC.DBFormat(gcODBC.DBFormat(txtBirthDate.Text, TransTypeFormat.dbDateServer), TransTypeFormat.dbInteger, True)
+        txtAge.Text = gcODBC.DBFormat(gcODBC.DBFormat(txtBirthDate.Text, TransTypeFormat.dbDateServer), TransTypeFormat.mmFormatInt, True)
         ' Val reads the leading number and gives 0 for non-numeric text, which then shows as under
         ' 18.
         dblAge = Val(Trim(txtAge.Text))

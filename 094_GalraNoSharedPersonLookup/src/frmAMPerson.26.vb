@@ -55,7 +55,7 @@ Partial Friend Class frmAMPerson
         If GetActiveControl.Handle.ToInt32 = cmdCancel.Handle.ToInt32 Then Exit Sub
         ' Values set while the form loads must not mark the record changed or fire event actions.
         If mbLoading Then Exit Sub
-        gcEventsSettings.UseObject(cboChurch, EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboChurch, EventAction.ngEAClickCombo, Nothing)
 
         mbDirty = True
         On Error GoTo 0
@@ -65,7 +65,7 @@ Partial Friend Class frmAMPerson
          
         If GetActiveControl.Handle.ToInt32 = cmdCancel.Handle.ToInt32 Then Exit Sub
         If mbLoading Then Exit Sub
-        gcEventsSettings.UseObject(cboPrefix, EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboPrefix, EventAction.ngEAClickCombo, Nothing)
 
         mbDirty = True
         On Error GoTo 0
@@ -76,7 +76,7 @@ Partial Friend Class frmAMPerson
          
         If GetActiveControl.Handle.ToInt32 = cmdCancel.Handle.ToInt32 Then Exit Sub
         If mbLoading Then Exit Sub
-        gcEventsSettings.UseObject(cboSuffix, EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboSuffix, EventAction.ngEAClickCombo, Nothing)
 
         mbDirty = True
         On Error GoTo 0
@@ -97,7 +97,7 @@ Partial Friend Class frmAMPerson
         ' Only the Down arrow runs the configured KeyDown actions, and no key marks the record
         ' changed here.
         If KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventsSettings.UseObject(cboChurch, EventAction.KeyDown, Nothing)
+            gcEventsSettings.UseObject(cboChurch, EventAction.ngEADownArrowCombo, Nothing)
         End If
     End Sub
 
@@ -116,7 +116,7 @@ Partial Friend Class frmAMPerson
         ' search.
         sOriginalText = cboChurch.Text
 
-        gcEventsSettings.UseObject(cboChurch, EventAction.Leave, "ml_church")
+        gcEventsSettings.UseObject(cboChurch, EventAction.ngEALostFocusStateCombo, "ml_church")
         If sOriginalText <> vbNullString Then
             gcMisc.ComboFindString(cboChurch, sOriginalText)
         End If
@@ -135,7 +135,7 @@ Partial Friend Class frmAMPerson
          
         If mbLoading Then Exit Sub
 
-        gcEventsSettings.UseObject(cboCountry.Item(Index), EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboCountry.Item(Index), EventAction.ngEAClickCombo, Nothing)
 
         mbDirty = True
         ' Address changes are tracked apart from the general dirty flag.
@@ -148,7 +148,7 @@ Partial Friend Class frmAMPerson
         Dim KeyCode As Short = eventArgs.KeyCode
          
         If KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventsSettings.UseObject(cboCountry.Item(Index), EventAction.KeyDown, Nothing)
+            gcEventsSettings.UseObject(cboCountry.Item(Index), EventAction.ngEADownArrowCombo, Nothing)
         End If
 
         ' Any key, not only Down, marks the country as changed.
@@ -162,7 +162,7 @@ Partial Friend Class frmAMPerson
         If gcEventsSettings.HandledNewCombo Then Exit Sub
 
         cboCountry_ClickEvent(cboCountry.Item(Index), New System.EventArgs())
-        gcEventsSettings.UseObject(cboCountry.Item(Index), EventAction.Leave, "ml_country")
+        gcEventsSettings.UseObject(cboCountry.Item(Index), EventAction.ngEALostFocusStateCombo, "ml_country")
         mbCancel = False
 
         ' Index 0 reports to mcZip, and every other index reports to mcZip2.
@@ -183,7 +183,7 @@ Partial Friend Class frmAMPerson
 
         If mbLoading Then Exit Sub
 
-        gcEventsSettings.UseObject(cboCounty(Index), EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboCounty(Index), EventAction.ngEAClickCombo, Nothing)
 
         mbDirty = True
         mbAddrDirty = True
@@ -195,7 +195,7 @@ Partial Friend Class frmAMPerson
         Dim KeyCode As Short = eventArgs.KeyCode
          
         If KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventsSettings.UseObject(cboCounty.Item(Index), EventAction.KeyDown, Nothing)
+            gcEventsSettings.UseObject(cboCounty.Item(Index), EventAction.ngEADownArrowCombo, Nothing)
         End If
     End Sub
 
@@ -210,7 +210,7 @@ Partial Friend Class frmAMPerson
         ' The text is captured before the Leave actions and selected again afterwards, as in the
         ' other Leave handlers.
         sOriginalText = cboCounty.Item(Index).Text
-        gcEventsSettings.UseObject(cboCounty.Item(Index), EventAction.Leave, "ml_county")
+        gcEventsSettings.UseObject(cboCounty.Item(Index), EventAction.ngEALostFocusStateCombo, "ml_county")
         If sOriginalText <> vbNullString Then gcMisc.ComboFindString(cboCounty.Item(Index), sOriginalText)
         mbCancel = False
 
@@ -222,7 +222,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboLang_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboLang.ClickEvent
 
-        gcEventsSettings.UseObject(cboLang, EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboLang, EventAction.ngEAClickCombo, Nothing)
 
         mbDirty = True
 
@@ -237,7 +237,7 @@ Partial Friend Class frmAMPerson
 
          
         If KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventsSettings.UseObject(cboLang, EventAction.KeyDown, Nothing)
+            gcEventsSettings.UseObject(cboLang, EventAction.ngEADownArrowCombo, Nothing)
         End If
     End Sub
 
@@ -250,7 +250,7 @@ Partial Friend Class frmAMPerson
         cboLang_ClickEvent(cboLang, New System.EventArgs())
         sOriginalText = cboLang.Text
 
-        gcEventsSettings.UseObject(cboLang, EventAction.Leave, "ml_language")
+        gcEventsSettings.UseObject(cboLang, EventAction.ngEALostFocusStateCombo, "ml_language")
         If sOriginalText <> vbNullString Then
             gcMisc.ComboFindString(cboLang, sOriginalText)
         End If
@@ -261,7 +261,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboMrtlStat_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboMrtlStat.ClickEvent
 
-        gcEventsSettings.UseObject(cboMrtlStat, EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboMrtlStat, EventAction.ngEAClickCombo, Nothing)
 
         mbDirty = True
 
@@ -276,7 +276,7 @@ Partial Friend Class frmAMPerson
 
          
         If KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventsSettings.UseObject(cboMrtlStat, EventAction.KeyDown, Nothing)
+            gcEventsSettings.UseObject(cboMrtlStat, EventAction.ngEADownArrowCombo, Nothing)
         End If
     End Sub
 
@@ -286,7 +286,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboNotice_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboNotice.ClickEvent
 
-        gcEventsSettings.UseObject(cboNotice, EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboNotice, EventAction.ngEAClickCombo, Nothing)
 
         ' Privacy notice changes carry their own dirty flag as well as the general one.
         mbPrivacyDirty = True
@@ -303,7 +303,7 @@ Partial Friend Class frmAMPerson
 
 
         If KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventsSettings.UseObject(cboNotice, EventAction.KeyDown, Nothing)
+            gcEventsSettings.UseObject(cboNotice, EventAction.ngEADownArrowCombo, Nothing)
         End If
     End Sub
 
@@ -323,7 +323,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboPatientStatus_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboPatientStatus.ClickEvent
 
-        gcEventsSettings.UseObject(cboPatientStatus, EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboPatientStatus, EventAction.ngEAClickCombo, Nothing)
 
         mbDirty = True
     End Sub
@@ -337,7 +337,7 @@ Partial Friend Class frmAMPerson
 
          
         If KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventsSettings.UseObject(cboPatientStatus, EventAction.KeyDown, Nothing)
+            gcEventsSettings.UseObject(cboPatientStatus, EventAction.ngEADownArrowCombo, Nothing)
         End If
     End Sub
 
@@ -357,7 +357,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboRace_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboRace.ClickEvent
        
-        gcEventsSettings.UseObject(cboRace, EventAction.Click, Nothing)
+        gcEventsSettings.UseObject(cboRace, EventAction.ngEAClickCombo, Nothing)
         ' Only real race rows go into the order list, so row 0 (the order command) and the decline
         ' row are left out here.
         If Not cboRace.ListIndex = 0 And cboRace.Items.Item(cboRace.ListIndex).TagVariant <> ngDeclineToSpecify Then

@@ -68,7 +68,7 @@ Partial Friend Class frmAMPerson
         ' Only the Down arrow is passed on, as a click action. Other keys keep the control's
         ' default handling.
         If e.KeyCode = Keys.Down Then
-            gcEventsSettings.UseObject(cboRace, EventSettings.EventAction.eaClick, Nothing)
+            gcEventsSettings.UseObject(cboRace, EventSettings.EventAction.ngEAClickCombo, Nothing)
         End If
     End Sub
 
@@ -100,7 +100,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboRelation_KeyDown(sender As Object, e As KeyEventArgs) Handles cboRelation.KeyDown
         If e.KeyCode = Keys.Down Then
-            gcEventsSettings.UseObject(cboRelation, EventSettings.EventAction.eaClick, Nothing)
+            gcEventsSettings.UseObject(cboRelation, EventSettings.EventAction.ngEAClickCombo, Nothing)
         End If
     End Sub
 
@@ -142,7 +142,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboReligion_KeyDown(sender As Object, e As KeyEventArgs) Handles cboReligion.KeyDown
         If e.KeyCode = Keys.Down Then
-            gcEventsSettings.UseObject(cboReligion, EventSettings.EventAction.eaClick, Nothing)
+            gcEventsSettings.UseObject(cboReligion, EventSettings.EventAction.ngEAClickCombo, Nothing)
         End If
     End Sub
 
@@ -160,7 +160,7 @@ Partial Friend Class frmAMPerson
             Dim lsTemp As String
             cboReligion_ClickEvent(cboReligion, New System.EventArgs())
             lsTemp = cboReligion.Text
-            gcEventsSettings.UseObject(cboReligion, EventSettings.EventAction.eaLeave, "ml_religion")
+            gcEventsSettings.UseObject(cboReligion, EventSettings.EventAction.ngEALostFocusStateCombo, "ml_religion")
             If lsTemp <> vbNullString Then gcMisc.ComboFindString(cboReligion, lsTemp)
             ' Leaving with a religion in place clears any pending cancel.
             mbCancel = False
@@ -180,7 +180,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboSex_KeyDown(sender As Object, e As KeyEventArgs) Handles cboSex.KeyDown
         If e.KeyCode = Keys.Down Then
-            gcEventsSettings.UseObject(cboSex, EventSettings.EventAction.eaClick, Nothing)
+            gcEventsSettings.UseObject(cboSex, EventSettings.EventAction.ngEAClickCombo, Nothing)
         End If
     End Sub
 
@@ -209,7 +209,7 @@ Partial Friend Class frmAMPerson
     Private Sub cboState_KeyDownEvent(eventSender As Object, eventArgs As KeyEventArgs) Handles cboState.KeyDownEvent
         Dim Index As Short = cboState.GetIndex(CType(eventSender, MITAREXComboEx))
         If eventArgs.KeyCode = Keys.Down Then
-            gcEventsSettings.UseObject(cboState.Item(Index), EventSettings.EventAction.eaClick, Nothing)
+            gcEventsSettings.UseObject(cboState.Item(Index), EventSettings.EventAction.ngEAClickCombo, Nothing)
         End If
     End Sub
 
@@ -220,7 +220,7 @@ Partial Friend Class frmAMPerson
     Private Sub cboState_Leave(eventSender As Object, eventArgs As EventArgs) Handles cboState.Leave
         Dim Index As Short = cboState.GetIndex(CType(eventSender, MITAREXComboEx))
         cboState_ClickEvent(cboState.Item(Index), New System.EventArgs())
-        gcEventsSettings.UseObject(cboState.Item(Index), EventSettings.EventAction.eaLeave, "ct_state")
+        gcEventsSettings.UseObject(cboState.Item(Index), EventSettings.EventAction.ngEALostFocusStateCombo, "ct_state")
     End Sub
 
     Private Sub cboStatusChngReason_Change(eventSender As Object, eventArgs As EventArgs) Handles cboStatusChngReason.Change
@@ -238,7 +238,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboStatusChngReason_KeyDown(sender As Object, e As KeyEventArgs) Handles cboStatusChngReason.KeyDown
         If e.KeyCode = Keys.Down Then
-            gcEventsSettings.UseObject(cboStatusChngReason, EventSettings.EventAction.eaClick, Nothing)
+            gcEventsSettings.UseObject(cboStatusChngReason, EventSettings.EventAction.ngEAClickCombo, Nothing)
         End If
     End Sub
 
@@ -257,7 +257,7 @@ Partial Friend Class frmAMPerson
 
     Private Sub cboStudStat_KeyDown(sender As Object, e As KeyEventArgs) Handles cboStudStat.KeyDown
         If e.KeyCode = Keys.Down Then
-            gcEventsSettings.UseObject(cboStudStat, EventSettings.EventAction.eaClick, Nothing)
+            gcEventsSettings.UseObject(cboStudStat, EventSettings.EventAction.ngEAClickCombo, Nothing)
         End If
     End Sub
 

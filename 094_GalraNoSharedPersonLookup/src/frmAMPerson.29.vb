@@ -9,7 +9,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 #End Region
 
 Partial Friend Class frmAMPerson
-	Inherits Epm.Base.TALBETRABaseForm
+	Inherits Epm.Base.NGEPMBaseForm
 
 
 #Region "   Private variables and enums"

@@ -12,8 +12,8 @@ Partial Friend Class frmAMPerson
 			.Mode = .mmModeOpen
 			.KeyID = msHOHID
 			.AltKeyID = msPersonID
-			.Date1 = gcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 4), GalraNo.Epm.Components.Odbc.TransTypeFormat.Date)
-			.Date2 = gcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 5), GalraNo.Epm.Components.Odbc.TransTypeFormat.Date)
+			.Date1 = gcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 4), GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
+			.Date2 = gcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 5), GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
 			.DisplayForm = SystemForms.ModeFamilyInfo
 			.PersonFamilyInfoId = gcODBC.DBFormat(mclstFamilyInfo.TextMatrix(mclstFamilyInfo.ListIndex, 6), GalraNo.Epm.Components.Odbc.TransTypeFormat.GUID)
 			.DisableSlidingFee = False
@@ -345,9 +345,9 @@ l_Error:
 			igPic.Display.Background.Color.Red = SystemColors.Control.R
 			igPic.Display.Background.Color.Green = SystemColors.Control.G
 			igPic.Display.Background.Color.Blue = SystemColors.Control.B
-			igPic.Display.Layout.FitMode = ImageGear.Display.ImGearFitModes.ActualSize
-			igPic.Display.Layout.Alignment.Vertical = ImageGear.Display.ImGearAlignmentVModes.TopEdge
-			igPic.Display.Layout.Alignment.Horizontal = ImageGear.Display.ImGearAlignmentHModes.LeftEdge
+			igPic.Display.Layout.FitMode = ImageGear.Display.ImGearFitModes.ACTUAL_SIZE
+			igPic.Display.Layout.Alignment.Vertical = ImageGear.Display.ImGearAlignmentVModes.TOP
+			igPic.Display.Layout.Alignment.Horizontal = ImageGear.Display.ImGearAlignmentHModes.LEFT
 		End If
 		igPic.Visible = Not igPic.Page Is Nothing 'Added for resolving issue 18965- violation error.
 		igPic.Update()

@@ -169,7 +169,7 @@ ErrorHandler:
 
 	'5.4.21.233
 	Private Sub cboEthnicity_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboEthnicity.ClickEvent
-		gcEventsSettings.UseObject(cboEthnicity, Epm.Components.EventSettings.EventAction.Click, Nothing)
+		gcEventsSettings.UseObject(cboEthnicity, Epm.Components.EventSettings.EventAction.ngEAClickCombo, Nothing)
 		mbDirty = True 	
 	End Sub
 	
@@ -183,7 +183,7 @@ ErrorHandler:
 	Private Sub cboEthnicity_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboEthnicity.KeyDown
 		' Only the Down arrow is forwarded. Other keys get the control's default handling.
 		If e.KeyCode = System.Windows.Forms.Keys.Down Then
-			gcEventsSettings.UseObject(cboEthnicity, Epm.Components.EventSettings.EventAction.KeyDown, Nothing)
+			gcEventsSettings.UseObject(cboEthnicity, Epm.Components.EventSettings.EventAction.ngEADownArrowCombo, Nothing)
 		End If
 	End Sub
 
@@ -199,7 +199,7 @@ ErrorHandler:
 		' The text is captured before UseObject and looked up again afterwards, so the user's
 		' entry is reselected after the Leave handling. An empty entry is not searched for.
 		lsOldValue = cboEthnicity.Text
-		gcEventsSettings.UseObject(cboEthnicity, Epm.Components.EventSettings.EventAction.Leave, "ml_ethnicity")
+		gcEventsSettings.UseObject(cboEthnicity, Epm.Components.EventSettings.EventAction.ngEALostFocusStateCombo, "ml_ethnicity")
 		
 		If lsOldValue <> vbNullString Then gcMisc.ComboFindString(cboEthnicity, lsOldValue, Nothing)
 		'5.4.28.327
@@ -214,7 +214,7 @@ ErrorHandler:
 	
 	'5.4.21.233
 	Private Sub cboAddressType_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAddressType.ClickEvent
-		gcEventsSettings.UseObject(cboAddressType, Epm.Components.EventSettings.EventAction.Click, Nothing)
+		gcEventsSettings.UseObject(cboAddressType, Epm.Components.EventSettings.EventAction.ngEAClickCombo, Nothing)
 		mbDirty = True 	
 	End Sub
 	
@@ -226,7 +226,7 @@ ErrorHandler:
 	'5.6.00.055
 	Private Sub cboAddressType_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboAddressType.KeyDown
 		If e.KeyCode = System.Windows.Forms.Keys.Down Then
-			gcEventsSettings.UseObject(cboAddressType, Epm.Components.EventSettings.EventAction.KeyDown, Nothing)
+			gcEventsSettings.UseObject(cboAddressType, Epm.Components.EventSettings.EventAction.ngEADownArrowCombo, Nothing)
 		End If
 	End Sub
 	
@@ -240,7 +240,7 @@ ErrorHandler:
 		cboAddressType_ClickEvent(cboAddressType, New System.EventArgs())
 		
 		lsOldValue = cboAddressType.Text
-		gcEventsSettings.UseObject(cboAddressType, Epm.Components.EventSettings.EventAction.Leave, "ml_address_type")
+		gcEventsSettings.UseObject(cboAddressType, Epm.Components.EventSettings.EventAction.ngEALostFocusStateCombo, "ml_address_type")
 		
 		If lsOldValue <> vbNullString Then gcMisc.ComboFindString(cboAddressType, lsOldValue, Nothing)
 		'5.4.28.327
@@ -254,7 +254,7 @@ ErrorHandler:
 
 	'5.4.21.233
 	Private Sub cboSecAddressType_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboSecAddressType.ClickEvent
-		gcEventsSettings.UseObject(cboSecAddressType, Epm.Components.EventSettings.EventAction.Click, Nothing)
+		gcEventsSettings.UseObject(cboSecAddressType, Epm.Components.EventSettings.EventAction.ngEAClickCombo, Nothing)
 		mbDirty = True 	
 	End Sub
 	
@@ -267,7 +267,7 @@ ErrorHandler:
 	'5.6.00.055
 	Private Sub cboSecAddressType_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboSecAddressType.KeyDown
 		If e.KeyCode = System.Windows.Forms.Keys.Down Then
-			gcEventsSettings.UseObject(cboSecAddressType, Epm.Components.EventSettings.EventAction.KeyDown, Nothing)
+			gcEventsSettings.UseObject(cboSecAddressType, Epm.Components.EventSettings.EventAction.ngEADownArrowCombo, Nothing)
 		End If
 	End Sub
 	
@@ -280,7 +280,7 @@ ErrorHandler:
 		cboSecAddressType_ClickEvent(cboSecAddressType, New System.EventArgs())
 		
 		lsOldValue = cboSecAddressType.Text
-		gcEventsSettings.UseObject(cboSecAddressType, Epm.Components.EventSettings.EventAction.Leave, "ml_address_type")
+		gcEventsSettings.UseObject(cboSecAddressType, Epm.Components.EventSettings.EventAction.ngEALostFocusStateCombo, "ml_address_type")
 		
 		If lsOldValue <> vbNullString Then gcMisc.ComboFindString(cboSecAddressType, lsOldValue, Nothing)
 		'5.4.28.327

@@ -105,16 +105,16 @@ Partial Friend Class frmAMPerson
       .AddParmVar("pio_person_id", Nothing)
       .Parm(.ParmCount - 1).ParmDirection = ParmDirection.Output
 
-      .AddParmObject("pi_last_name", txtLast, TransTypeFormat.String)
-      .AddParmObject("pi_first_name", txtFirst, TransTypeFormat.String)
-      .AddParmObject("pi_middle_name", txtMiddle, TransTypeFormat.String)
-      .AddParmVar("pi_site_id", gcMisc.SiteID, TransTypeFormat.String)
-      .AddParmObject("pi_prior_last_name", txtPrev, TransTypeFormat.String)
-      .AddParmObject("pi_address_line_1", txtAddress1(0), TransTypeFormat.String)
-      .AddParmObject("pi_address_line_2", txtAddress2(0), TransTypeFormat.String)
-      .AddParmObject("pi_city", txtCity(0), TransTypeFormat.String)
-      .AddParmObject("pi_state", cboState(0), TransTypeFormat.String)
-      .AddParmObject("pi_zip", txtZip(0), TransTypeFormat.String)
+      .AddParmObject("pi_last_name", txtLast, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_first_name", txtFirst, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_middle_name", txtMiddle, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_site_id", gcMisc.SiteID, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_prior_last_name", txtPrev, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_address_line_1", txtAddress1(0), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_address_line_2", txtAddress2(0), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_city", txtCity(0), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_state", cboState(0), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_zip", txtZip(0), TransTypeFormat.mmFormatText)
 
       ' A country typed in rather than picked from the list (ListIndex -1) is resolved to its ID
       ' by matching the description in mstr_lists. Rows flagged as deleted are skipped. The same
@@ -150,12 +150,12 @@ Partial Friend Class frmAMPerson
           lcCountry = lvResult(1, 1)
         End If
 
-        .AddParmVar("pi_country_id", lcCountry, TransTypeFormat.String)
+        .AddParmVar("pi_country_id", lcCountry, TransTypeFormat.mmFormatText)
         lvQuery = Nothing
 
       Else
         ' An empty entry or one picked from the list is passed as the control itself.
-        .AddParmObject("pi_country_id", cboCountry(0), TransTypeFormat.String)
+        .AddParmObject("pi_country_id", cboCountry(0), TransTypeFormat.mmFormatText)
       End If
       If Not String.IsNullOrEmpty(cboCounty(0).Text) AndAlso cboCounty(0).ListIndex = -1 Then
 
@@ -184,19 +184,19 @@ Partial Friend Class frmAMPerson
           lcCounty = lvResult(1, 1)
         End If
 
-        .AddParmVar("pi_county_id", lcCounty, TransTypeFormat.String)
+        .AddParmVar("pi_county_id", lcCounty, TransTypeFormat.mmFormatText)
         lvQuery = Nothing
 
       Else
-        .AddParmObject("pi_county_id", cboCounty(0), TransTypeFormat.String)
+        .AddParmObject("pi_county_id", cboCounty(0), TransTypeFormat.mmFormatText)
       End If
-      .AddParmVar("pi_country", cboCountry(0).Text, TransTypeFormat.String)
-      .AddParmVar("pi_county", cboCounty(0).Text, TransTypeFormat.String)
-      .AddParmObject("pi_sec_address_line_1", txtAddress1(1), TransTypeFormat.String)
-      .AddParmObject("pi_sec_address_line_2", txtAddress2(1), TransTypeFormat.String)
-      .AddParmObject("pi_sec_city", txtCity(1), TransTypeFormat.String)
-      .AddParmObject("pi_sec_state", cboState(1), TransTypeFormat.String)
-      .AddParmObject("pi_sec_zip", txtZip(1), TransTypeFormat.String)
+      .AddParmVar("pi_country", cboCountry(0).Text, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_county", cboCounty(0).Text, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_sec_address_line_1", txtAddress1(1), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_sec_address_line_2", txtAddress2(1), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_sec_city", txtCity(1), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_sec_state", cboState(1), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_sec_zip", txtZip(1), TransTypeFormat.mmFormatText)
 
       If Not String.IsNullOrEmpty(cboCountry(1).Text) AndAlso cboCountry(1).ListIndex = -1 Then
 
@@ -225,11 +225,11 @@ Partial Friend Class frmAMPerson
           lcCountry = lvResult(1, 1)
         End If
 
-        .AddParmVar("pi_sec_country_id", lcCountry, TransTypeFormat.String)
+        .AddParmVar("pi_sec_country_id", lcCountry, TransTypeFormat.mmFormatText)
         lvQuery = Nothing
 
       Else
-        .AddParmObject("pi_sec_country_id", cboCountry(1), TransTypeFormat.String)
+        .AddParmObject("pi_sec_country_id", cboCountry(1), TransTypeFormat.mmFormatText)
       End If
       If Not String.IsNullOrEmpty(cboCounty(1).Text) AndAlso cboCounty(1).ListIndex = -1 Then
 
@@ -258,38 +258,38 @@ Partial Friend Class frmAMPerson
           lcCounty = lvResult(1, 1)
         End If
 
-        .AddParmVar("pi_sec_county_id", lcCounty, TransTypeFormat.String)
+        .AddParmVar("pi_sec_county_id", lcCounty, TransTypeFormat.mmFormatText)
         lvQuery = Nothing
 
       Else
-        .AddParmObject("pi_sec_county_id", cboCounty(1), TransTypeFormat.String)
+        .AddParmObject("pi_sec_county_id", cboCounty(1), TransTypeFormat.mmFormatText)
       End If
-      .AddParmVar("pi_sec_country", cboCountry(1).Text, TransTypeFormat.String)
-      .AddParmVar("pi_sec_county", cboCounty(1).Text, TransTypeFormat.String)
-      .AddParmObject("pi_int_home_phone", txtIntHomePhone, TransTypeFormat.String)
-      .AddParmObject("pi_int_work_phone", txtIntWorkPhone, TransTypeFormat.String)
-      .AddParmObject("pi_int_zip", txtIntZip, TransTypeFormat.String)
-      .AddParmObject("pi_date_of_birth", txtBirthDate, TransTypeFormat.Date)
-      .AddParmObject("pi_sex", cboSex, TransTypeFormat.String)
-      .AddParmObject("pi_ssn", txtSSN, TransTypeFormat.String)
-      .AddParmObject("pi_marital_status", cboMrtlStat, TransTypeFormat.String)
-      .AddParmObject("pi_expired_ind", chkExpired, TransTypeFormat.String)
-      .AddParmObject("pi_expired_date", txtExpDate, TransTypeFormat.Date)
-      .AddParmObject("pi_smoker_ind", chkSmoker, TransTypeFormat.String)
-      .AddParmObject("pi_veteran_ind", chkVet, TransTypeFormat.String)
+      .AddParmVar("pi_sec_country", cboCountry(1).Text, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_sec_county", cboCounty(1).Text, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_int_home_phone", txtIntHomePhone, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_int_work_phone", txtIntWorkPhone, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_int_zip", txtIntZip, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_date_of_birth", txtBirthDate, TransTypeFormat.mmFormatDate)
+      .AddParmObject("pi_sex", cboSex, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_ssn", txtSSN, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_marital_status", cboMrtlStat, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_expired_ind", chkExpired, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_expired_date", txtExpDate, TransTypeFormat.mmFormatDate)
+      .AddParmObject("pi_smoker_ind", chkSmoker, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_veteran_ind", chkVet, TransTypeFormat.mmFormatText)
 
       ' The contact indicators are sent only when this practice preference is on. The notification
       ' flag is added only if at least one notice preference was counted, and is left out
       ' otherwise.
       If gcODBC.GetPracticePref(PreferenceKeyID.MPI_ENABLE_EMAIL_PREFERENCE, False) Then
-        .AddParmObject("pi_email_ind", chkEmail, TransTypeFormat.String)
-        .AddParmObject("pi_phone_ind", chkPhoneCall, TransTypeFormat.String)
-        .AddParmObject("pi_portal_ind", chkPortal, TransTypeFormat.String)
-        .AddParmObject("pi_sms_ind", chkSMS, TransTypeFormat.String)
-        .AddParmObject("pi_voice_ind", chkVoice, TransTypeFormat.String)
-        .AddParmObject("pi_optout_ind", chkOptOut, TransTypeFormat.String)
+        .AddParmObject("pi_email_ind", chkEmail, TransTypeFormat.mmFormatText)
+        .AddParmObject("pi_phone_ind", chkPhoneCall, TransTypeFormat.mmFormatText)
+        .AddParmObject("pi_portal_ind", chkPortal, TransTypeFormat.mmFormatText)
+        .AddParmObject("pi_sms_ind", chkSMS, TransTypeFormat.mmFormatText)
+        .AddParmObject("pi_voice_ind", chkVoice, TransTypeFormat.mmFormatText)
+        .AddParmObject("pi_optout_ind", chkOptOut, TransTypeFormat.mmFormatText)
         If msNumOfNoticPrefchecked > 0 Then
-          .AddParmVar("pi_notific_pref_ind", "Y", TransTypeFormat.String)
+          .AddParmVar("pi_notific_pref_ind", "Y", TransTypeFormat.mmFormatText)
         End If
       End If
 
@@ -323,8 +323,8 @@ Partial Friend Class frmAMPerson
             sRace = IIf(sRace = String.Empty, cboRace.Items.Item(iItem).Text, sRace & ";" & cboRace.Items.Item(iItem).Text)
           End If
         Next
-        .AddParmVar("pi_race", sRace, TransTypeFormat.String)
-        .AddParmObject("pi_race_id", cboRace, TransTypeFormat.String)
+        .AddParmVar("pi_race", sRace, TransTypeFormat.mmFormatText)
+        .AddParmObject("pi_race_id", cboRace, TransTypeFormat.mmFormatText)
       ElseIf gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.MULTI_RACE, False) Then
         Dim sRace As String = String.Empty
         Dim iItem As Integer
@@ -333,27 +333,27 @@ Partial Friend Class frmAMPerson
             sRace = IIf(sRace = String.Empty, cboUDS(5).Items(iItem).Text, sRace & ";" & cboUDS(5).Items(iItem).Text)
           End If
         Next
-        .AddParmVar("pi_race", sRace, TransTypeFormat.String)
-        .AddParmObject("pi_race_id", cboUDS(5), TransTypeFormat.String)
+        .AddParmVar("pi_race", sRace, TransTypeFormat.mmFormatText)
+        .AddParmObject("pi_race_id", cboUDS(5), TransTypeFormat.mmFormatText)
       Else
-        .AddParmObject("pi_race_id", cboRace, TransTypeFormat.String)
+        .AddParmObject("pi_race_id", cboRace, TransTypeFormat.mmFormatText)
       End If
 
       ' If neither ethnicity preference is set, no pi_ethnicity text is sent.
       If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.REQUIRE_ETHNICITY_VERIFICATION, False) Then
-        .AddParmVar("pi_ethnicity", cboEthnicity.Text, TransTypeFormat.String)
-        .AddParmObject("pi_ethnicity_id", cboEthnicity, TransTypeFormat.String)
+        .AddParmVar("pi_ethnicity", cboEthnicity.Text, TransTypeFormat.mmFormatText)
+        .AddParmObject("pi_ethnicity_id", cboEthnicity, TransTypeFormat.mmFormatText)
       ElseIf gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.MULTI_ETHNICITY, False) Then
-        .AddParmVar("pi_ethnicity", cboUDS(6).Text, TransTypeFormat.String)
-        .AddParmObject("pi_ethnicity_id", cboUDS(6), TransTypeFormat.String)
+        .AddParmVar("pi_ethnicity", cboUDS(6).Text, TransTypeFormat.mmFormatText)
+        .AddParmObject("pi_ethnicity_id", cboUDS(6), TransTypeFormat.mmFormatText)
       End If
 
 
-      .AddParmVar("pi_language", cboLang.Text, TransTypeFormat.String)
-      .AddParmVar("pi_religion", cboReligion.Text, TransTypeFormat.String)
-      .AddParmVar("pi_church", cboChurch.Text, TransTypeFormat.String)
-      .AddParmObject("pi_ethnicity_id", cboEthnicity, TransTypeFormat.String)
-      .AddParmObject("pi_language_id", cboLang, TransTypeFormat.String)
+      .AddParmVar("pi_language", cboLang.Text, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_religion", cboReligion.Text, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_church", cboChurch.Text, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_ethnicity_id", cboEthnicity, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_language_id", cboLang, TransTypeFormat.mmFormatText)
 
       If Not String.IsNullOrEmpty(cboReligion.Text) AndAlso cboReligion.ListIndex = -1 Then
 
@@ -382,11 +382,11 @@ Partial Friend Class frmAMPerson
           lcReligion = lvResult(1, 1)
         End If
 
-        .AddParmVar("pi_religion_id", lcReligion, TransTypeFormat.String)
+        .AddParmVar("pi_religion_id", lcReligion, TransTypeFormat.mmFormatText)
         lvQuery = Nothing
 
       Else
-        .AddParmObject("pi_religion_id", cboReligion, TransTypeFormat.String)
+        .AddParmObject("pi_religion_id", cboReligion, TransTypeFormat.mmFormatText)
       End If
 
       If Not String.IsNullOrEmpty(cboChurch.Text) AndAlso cboChurch.ListIndex = -1 Then
@@ -416,11 +416,11 @@ Partial Friend Class frmAMPerson
           lcChurch = lvResult(1, 1)
         End If
 
-        .AddParmVar("pi_church_id", lcChurch, TransTypeFormat.String)
+        .AddParmVar("pi_church_id", lcChurch, TransTypeFormat.mmFormatText)
         lvQuery = Nothing
 
       Else
-        .AddParmObject("pi_church_id", cboChurch, TransTypeFormat.String)
+        .AddParmObject("pi_church_id", cboChurch, TransTypeFormat.mmFormatText)
       End If
 
       ' For a picked or empty prefix the trimmed text is sent as well, but for a typed one only
@@ -452,12 +452,12 @@ Partial Friend Class frmAMPerson
           lcPrefix = lvResult(1, 1)
         End If
 
-        .AddParmVar("pi_prefix_id", lcPrefix, TransTypeFormat.String)
+        .AddParmVar("pi_prefix_id", lcPrefix, TransTypeFormat.mmFormatText)
         lvQuery = Nothing
 
       Else
-        .AddParmObject("pi_prefix_id", cboPrefix, TransTypeFormat.String)
-        .AddParmVar("pi_prefix", cboPrefix.Text.Trim(), TransTypeFormat.String)
+        .AddParmObject("pi_prefix_id", cboPrefix, TransTypeFormat.mmFormatText)
+        .AddParmVar("pi_prefix", cboPrefix.Text.Trim(), TransTypeFormat.mmFormatText)
       End If
 
 
@@ -488,75 +488,75 @@ Partial Friend Class frmAMPerson
           lcSuffix = lvResult(1, 1)
         End If
 
-        .AddParmVar("pi_suffix_id", lcSuffix, TransTypeFormat.String)
+        .AddParmVar("pi_suffix_id", lcSuffix, TransTypeFormat.mmFormatText)
         lvQuery = Nothing
 
       Else
-        .AddParmObject("pi_suffix_id", cboSuffix, TransTypeFormat.String)
-        .AddParmVar("pi_suffix", cboSuffix.Text.Trim(), TransTypeFormat.String)
+        .AddParmObject("pi_suffix_id", cboSuffix, TransTypeFormat.mmFormatText)
+        .AddParmVar("pi_suffix", cboSuffix.Text.Trim(), TransTypeFormat.mmFormatText)
       End If
 
-      .AddParmVar("pi_address_type", cboAddressType.Text, TransTypeFormat.String)
-      .AddParmVar("pi_sec_address_type", cboSecAddressType.Text, TransTypeFormat.String)
-      .AddParmObject("pi_address_type_id", cboAddressType, TransTypeFormat.String)
-      .AddParmObject("pi_sec_address_type_id", cboSecAddressType, TransTypeFormat.String)
-      .AddParmVar("pi_user_id", (gcMisc.User), TransTypeFormat.Numeric)
-      .AddParmVar("pi_create_timestamp_tz", lngSrvrTzReferenceID, TransTypeFormat.Numeric)
-      .AddParmVar("pi_primarycare_prov_id", msPrimaryCare, TransTypeFormat.String)
-      .AddParmVar("pi_primarycare_prov_name", txtPCP.Text, TransTypeFormat.String)
-      .AddParmVar("pi_primary_dental_prov_id", msPrimaryDental, TransTypeFormat.String)
-      .AddParmVar("pi_primary_dental_prov_name", txtPDP.Text, TransTypeFormat.String)
-      .AddParmVar("pi_other_id_number", txtOtherIDNbr, TransTypeFormat.String)
-      .AddParmVar("pi_external_id", Nothing, TransTypeFormat.String)
-      .AddParmVar("pi_image_id", msImageID, TransTypeFormat.String)
-      .AddParmObject("pi_student_status", cboStudStat, TransTypeFormat.String)
-      .AddParmObject("pi_nickname", txtNickname, TransTypeFormat.String)
-      .AddParmObject("pi_uds_homeless_status_id", cboUDS(0), TransTypeFormat.String)
+      .AddParmVar("pi_address_type", cboAddressType.Text, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_sec_address_type", cboSecAddressType.Text, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_address_type_id", cboAddressType, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_sec_address_type_id", cboSecAddressType, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_user_id", (gcMisc.User), TransTypeFormat.mmFormatInt)
+      .AddParmVar("pi_create_timestamp_tz", lngSrvrTzReferenceID, TransTypeFormat.mmFormatInt)
+      .AddParmVar("pi_primarycare_prov_id", msPrimaryCare, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_primarycare_prov_name", txtPCP.Text, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_primary_dental_prov_id", msPrimaryDental, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_primary_dental_prov_name", txtPDP.Text, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_other_id_number", txtOtherIDNbr, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_external_id", Nothing, TransTypeFormat.mmFormatText)
+      .AddParmVar("pi_image_id", msImageID, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_student_status", cboStudStat, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_nickname", txtNickname, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_homeless_status_id", cboUDS(0), TransTypeFormat.mmFormatText)
       ' On Oracle these parameters have different names. Both branches must be kept in step when a
       ' parameter is added.
       If gcODBC.DBMS = DBMSList.Oracle Then
-        .AddParmObject("pi_UDS_MIG_WORKER_STATUS_ID", cboUDS(1), TransTypeFormat.String)
+        .AddParmObject("pi_UDS_MIG_WORKER_STATUS_ID", cboUDS(1), TransTypeFormat.mmFormatText)
       Else
-        .AddParmObject("pi_uds_migrant_wkr_status_id", cboUDS(1), TransTypeFormat.String)
+        .AddParmObject("pi_uds_migrant_wkr_status_id", cboUDS(1), TransTypeFormat.mmFormatText)
       End If
-      .AddParmObject("pi_uds_language_barrier_id", cboUDS(2), TransTypeFormat.String)
+      .AddParmObject("pi_uds_language_barrier_id", cboUDS(2), TransTypeFormat.mmFormatText)
       ' The coverage ID comes from column 0 of the search grid row at its ListIndex whenever the
       ' search box has text. With no text, Nothing is sent.
       If Len(txtSearchUDS.Text) > 0 Then
         If gcODBC.DBMS = DBMSList.Oracle Then
-          .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", mcUDSPrimaryMedCovSearch.TextMatrix(mcUDSPrimaryMedCovSearch.ListIndex, 0), TransTypeFormat.String)
+          .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", mcUDSPrimaryMedCovSearch.TextMatrix(mcUDSPrimaryMedCovSearch.ListIndex, 0), TransTypeFormat.mmFormatText)
         Else
-          .AddParmVar("pi_uds_primary_med_coverage_id", mcUDSPrimaryMedCovSearch.TextMatrix(mcUDSPrimaryMedCovSearch.ListIndex, 0), TransTypeFormat.String)
+          .AddParmVar("pi_uds_primary_med_coverage_id", mcUDSPrimaryMedCovSearch.TextMatrix(mcUDSPrimaryMedCovSearch.ListIndex, 0), TransTypeFormat.mmFormatText)
         End If
       Else
         If gcODBC.DBMS = DBMSList.Oracle Then
-          .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", Nothing, TransTypeFormat.String)
+          .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", Nothing, TransTypeFormat.mmFormatText)
         Else
-          .AddParmVar("pi_uds_primary_med_coverage_id", Nothing, TransTypeFormat.String)
+          .AddParmVar("pi_uds_primary_med_coverage_id", Nothing, TransTypeFormat.mmFormatText)
         End If
       End If
 
-      .AddParmObject("pi_home_phone", txtContactPhone(0), TransTypeFormat.String)
-      .AddParmObject("pi_home_phone_comment", txtContactComment(0), TransTypeFormat.String)
-      .AddParmObject("pi_day_phone", txtContactPhone(1), TransTypeFormat.String)
-      .AddParmObject("pi_day_phone_ext", txtContactExt(1), TransTypeFormat.String)
-      .AddParmObject("pi_day_phone_comment", txtContactComment(1), TransTypeFormat.String)
-      .AddParmObject("pi_alt_phone", txtContactPhone(2), TransTypeFormat.String)
-      .AddParmObject("pi_alt_phone_ext", txtContactExt(2), TransTypeFormat.String)
-      .AddParmObject("pi_alt_phone_comment", txtContactComment(2), TransTypeFormat.String)
-      .AddParmObject("pi_sec_home_phone", txtContactPhone(3), TransTypeFormat.String)
-      .AddParmObject("pi_sec_home_phone_comment", txtContactComment(3), TransTypeFormat.String)
+      .AddParmObject("pi_home_phone", txtContactPhone(0), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_home_phone_comment", txtContactComment(0), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_day_phone", txtContactPhone(1), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_day_phone_ext", txtContactExt(1), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_day_phone_comment", txtContactComment(1), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_alt_phone", txtContactPhone(2), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_alt_phone_ext", txtContactExt(2), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_alt_phone_comment", txtContactComment(2), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_sec_home_phone", txtContactPhone(3), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_sec_home_phone_comment", txtContactComment(3), TransTypeFormat.mmFormatText)
 
-      .AddParmObject("pi_email_address", txtContactEmail, TransTypeFormat.String)
-      .AddParmObject("pi_email_address_comment", txtContactComment(4), TransTypeFormat.String)
-      .AddParmObject("pi_cell_phone", txtContactPhone(4), TransTypeFormat.String)
-      .AddParmObject("pi_cell_phone_comment", txtContactComment(5), TransTypeFormat.String)
+      .AddParmObject("pi_email_address", txtContactEmail, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_email_address_comment", txtContactComment(4), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_cell_phone", txtContactPhone(4), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_cell_phone_comment", txtContactComment(5), TransTypeFormat.mmFormatText)
 
-      .AddParmObject("pi_contact_alert_ind", chkContactSysAlert, TransTypeFormat.String)
-      .AddParmObject("pi_contact_pref_id", cboContactPref, TransTypeFormat.String)
+      .AddParmObject("pi_contact_alert_ind", chkContactSysAlert, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_contact_pref_id", cboContactPref, TransTypeFormat.mmFormatText)
       .AddParmVar("pi_contact_pref_desc", cboContactPref.Text)
 
-      .AddParmVar("pi_alt_phone_desc", Nothing, TransTypeFormat.String)
+      .AddParmVar("pi_alt_phone_desc", Nothing, TransTypeFormat.mmFormatText)
       ' IDENTIFIES THE ORDER OF THE PHONE NUMBERS IN CONTACT PREFERENCE RADIO BUTTONS.
       For i = 0 To CType(cmdContact.Count - 1, Short)
         ' Builds pi_contact_seq from the first letter of each contact option button, taken top to
@@ -599,25 +599,25 @@ Partial Friend Class frmAMPerson
         End If
       Next
 
-      .AddParmVar("pi_contact_seq", sContactSeq, TransTypeFormat.String)
-      .AddParmObject("pi_uds_pub_hsng_pri_care_id", cboUDS(3), TransTypeFormat.String)
-      .AddParmObject("pi_uds_school_hlth_ctr_id", cboUDS(4), TransTypeFormat.String)
-      .AddParmObject("pi_self_pay", chkSelfPay, TransTypeFormat.String)
-      .AddParmObject("pi_enterprise_chart_ind", chkEnterpriseChart, TransTypeFormat.String)
-      .AddParmObject("pi_uds_tribal_affiliation_id", cboUDS(7), TransTypeFormat.String)
+      .AddParmVar("pi_contact_seq", sContactSeq, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_pub_hsng_pri_care_id", cboUDS(3), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_school_hlth_ctr_id", cboUDS(4), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_self_pay", chkSelfPay, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_enterprise_chart_ind", chkEnterpriseChart, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_tribal_affiliation_id", cboUDS(7), TransTypeFormat.mmFormatText)
 
-      .AddParmObject("pi_uds_blood_quantum_id", cboUDS(8), TransTypeFormat.String)
-      .AddParmObject("pi_uds_veteran_status", cboUDS(9), TransTypeFormat.String)
-      .AddParmObject("pi_uds_consent_to_treat", chkConsentToTreat, TransTypeFormat.String)
-      .AddParmObject("pi_community_code_id", cboCommCode, TransTypeFormat.String)
-      .AddParmObject("pi_uds_ihs_elig_status_id", cboUDS(10), TransTypeFormat.String)
-      .AddParmObject("pi_uds_tribal_class_id", cboUDS(11), TransTypeFormat.String)
-      .AddParmObject("pi_uds_decendancy_id", cboUDS(12), TransTypeFormat.String)
-      .AddParmObject("pi_uds_consent_to_treat_date", txtConsentToTreatDate, TransTypeFormat.Date)
-      .AddParmObject("pi_mothers_maiden_name", txtMothersMaidenName, TransTypeFormat.String)
-      .AddParmObject("pi_birth_mothers_lname", txtBirthMothersLName, TransTypeFormat.String)
-      .AddParmObject("pi_birth_mothers_fname", txtBirthMothersFName, TransTypeFormat.String)
-      .AddParmObject("pi_birth_mothers_mname", txtBirthMothersMName, TransTypeFormat.String)
+      .AddParmObject("pi_uds_blood_quantum_id", cboUDS(8), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_veteran_status", cboUDS(9), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_consent_to_treat", chkConsentToTreat, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_community_code_id", cboCommCode, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_ihs_elig_status_id", cboUDS(10), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_tribal_class_id", cboUDS(11), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_decendancy_id", cboUDS(12), TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_uds_consent_to_treat_date", txtConsentToTreatDate, TransTypeFormat.mmFormatDate)
+      .AddParmObject("pi_mothers_maiden_name", txtMothersMaidenName, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_birth_mothers_lname", txtBirthMothersLName, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_birth_mothers_fname", txtBirthMothersFName, TransTypeFormat.mmFormatText)
+      .AddParmObject("pi_birth_mothers_mname", txtBirthMothersMName, TransTypeFormat.mmFormatText)
     End With
 
     ' Only ngPersonNoErrors goes on to the follow-up steps. A duplicate key shows a message, and

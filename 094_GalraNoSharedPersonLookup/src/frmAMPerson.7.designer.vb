@@ -182,7 +182,7 @@ Partial Class frmAMPerson
         Me.chkVet = New System.Windows.Forms.CheckBox()
         Me._vsView_1 = New GalraNo.Epm.Components.UI.MITAREXTabPage()
         Me.lstSelectRaceOrder = New GalraNo.Epm.Components.ListBox.MITAREXListBox()
-        Me.ctlHelpPatientStatusDesignation = New GalraNo.Epm.Components.UI.NGEPMHelp()
+        Me.ctlHelpPatientStatusDesignation = New GalraNo.Epm.Components.UI.TALBETRAHelp()
         Me.lblPatientStatusDesignation = New System.Windows.Forms.Label()
         Me._cmdMenu_7 = New GalraNo.Epm.Components.UI.MITAREXFpBtn()
         Me.lstPatStatusDesignation = New GalraNo.Epm.Components.ListBox.MITAREXListBox()
@@ -243,7 +243,7 @@ Partial Class frmAMPerson
         Me._cmdMenu_1 = New GalraNo.Epm.Components.UI.MITAREXFpBtn()
         Me._vsView_4 = New GalraNo.Epm.Components.UI.MITAREXTabPage()
         Me.cmdConsent = New System.Windows.Forms.Button()
-        Me.ctlHelpPrivacy = New GalraNo.Epm.Components.UI.NGEPMHelp()
+        Me.ctlHelpPrivacy = New GalraNo.Epm.Components.UI.TALBETRAHelp()
         Me.txtNoticeNotes = New System.Windows.Forms.TextBox()
         Me.txtNoticeSent = New GalraNo.Epm.Components.UI.MITAREXDateCombo()
         Me.txtNoticeReceived = New GalraNo.Epm.Components.UI.MITAREXDateCombo()
@@ -269,7 +269,7 @@ Partial Class frmAMPerson
         Me.grpRelationshipInfo = New System.Windows.Forms.GroupBox()
         Me.lstRelations = New GalraNo.Epm.Components.ListBox.MITAREXListBox()
         Me._cmdMenu_2 = New GalraNo.Epm.Components.UI.MITAREXFpBtn()
-        Me.ctlHelpSupportRoles = New GalraNo.Epm.Components.UI.NGEPMHelp()
+        Me.ctlHelpSupportRoles = New GalraNo.Epm.Components.UI.TALBETRAHelp()
         Me._cmdMenu_6 = New GalraNo.Epm.Components.UI.MITAREXFpBtn()
         Me.lblSupportRoleInfo = New System.Windows.Forms.Label()
         Me.lstSupportRoleInfo = New GalraNo.Epm.Components.ListBox.MITAREXListBox()
@@ -289,7 +289,7 @@ Partial Class frmAMPerson
         Me._cboUDS_6 = New GalraNo.Epm.Components.UI.MITAREXComboEx()
         Me._cboUDS_5 = New GalraNo.Epm.Components.UI.MITAREXComboEx()
         Me.chkConsentToTreat = New System.Windows.Forms.CheckBox()
-        Me.ctlHelpUDS = New GalraNo.Epm.Components.UI.NGEPMHelp()
+        Me.ctlHelpUDS = New GalraNo.Epm.Components.UI.TALBETRAHelp()
         Me._fraUDS_1 = New System.Windows.Forms.GroupBox()
         Me.lblPovertyCat = New System.Windows.Forms.Label()
         Me.lblPercentPovDesc = New System.Windows.Forms.Label()
@@ -602,7 +602,7 @@ Partial Class frmAMPerson
         Me.lstSearchUDS.Location = New System.Drawing.Point(639, 563)
         Me.lstSearchUDS.Name = "lstSearchUDS"
         Me.lstSearchUDS.Parent = Me
-        Me.lstSearchUDS.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me.lstSearchUDS.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstSearchUDS.ScrollTips = False
         Me.lstSearchUDS.Size = New System.Drawing.Size(41, 27)
         Me.lstSearchUDS.TabIndex = 148
@@ -622,7 +622,7 @@ Partial Class frmAMPerson
         Me.lstSearch.Location = New System.Drawing.Point(179, 563)
         Me.lstSearch.Name = "lstSearch"
         Me.lstSearch.Parent = Me
-        Me.lstSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me.lstSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstSearch.ScrollTips = False
         Me.lstSearch.Size = New System.Drawing.Size(42, 27)
         Me.lstSearch.TabIndex = 139
@@ -642,7 +642,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_13.Location = New System.Drawing.Point(349, 560)
         Me._lstSearchUD_13.Name = "_lstSearchUD_13"
         Me._lstSearchUD_13.Parent = Me
-        Me._lstSearchUD_13.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_13.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_13.ScrollTips = False
         Me._lstSearchUD_13.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_13.TabIndex = 0
@@ -662,7 +662,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_12.Location = New System.Drawing.Point(349, 561)
         Me._lstSearchUD_12.Name = "_lstSearchUD_12"
         Me._lstSearchUD_12.Parent = Me
-        Me._lstSearchUD_12.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_12.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_12.ScrollTips = False
         Me._lstSearchUD_12.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_12.TabIndex = 0
@@ -682,7 +682,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_10.Location = New System.Drawing.Point(349, 560)
         Me._lstSearchUD_10.Name = "_lstSearchUD_10"
         Me._lstSearchUD_10.Parent = Me
-        Me._lstSearchUD_10.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_10.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_10.ScrollTips = False
         Me._lstSearchUD_10.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_10.TabIndex = 0
@@ -702,7 +702,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_9.Location = New System.Drawing.Point(629, 558)
         Me._lstSearchUD_9.Name = "_lstSearchUD_9"
         Me._lstSearchUD_9.Parent = Me
-        Me._lstSearchUD_9.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_9.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_9.ScrollTips = False
         Me._lstSearchUD_9.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_9.TabIndex = 138
@@ -722,7 +722,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_8.Location = New System.Drawing.Point(564, 563)
         Me._lstSearchUD_8.Name = "_lstSearchUD_8"
         Me._lstSearchUD_8.Parent = Me
-        Me._lstSearchUD_8.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_8.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_8.ScrollTips = False
         Me._lstSearchUD_8.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_8.TabIndex = 137
@@ -742,7 +742,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_5.Location = New System.Drawing.Point(479, 558)
         Me._lstSearchUD_5.Name = "_lstSearchUD_5"
         Me._lstSearchUD_5.Parent = Me
-        Me._lstSearchUD_5.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_5.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_5.ScrollTips = False
         Me._lstSearchUD_5.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_5.TabIndex = 136
@@ -762,7 +762,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_6.Location = New System.Drawing.Point(514, 563)
         Me._lstSearchUD_6.Name = "_lstSearchUD_6"
         Me._lstSearchUD_6.Parent = Me
-        Me._lstSearchUD_6.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_6.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_6.ScrollTips = False
         Me._lstSearchUD_6.Size = New System.Drawing.Size(49, 27)
         Me._lstSearchUD_6.TabIndex = 135
@@ -782,7 +782,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_7.Location = New System.Drawing.Point(594, 563)
         Me._lstSearchUD_7.Name = "_lstSearchUD_7"
         Me._lstSearchUD_7.Parent = Me
-        Me._lstSearchUD_7.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_7.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_7.ScrollTips = False
         Me._lstSearchUD_7.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_7.TabIndex = 134
@@ -802,7 +802,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_4.Location = New System.Drawing.Point(444, 558)
         Me._lstSearchUD_4.Name = "_lstSearchUD_4"
         Me._lstSearchUD_4.Parent = Me
-        Me._lstSearchUD_4.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_4.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_4.ScrollTips = False
         Me._lstSearchUD_4.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_4.TabIndex = 133
@@ -822,7 +822,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_3.Location = New System.Drawing.Point(394, 558)
         Me._lstSearchUD_3.Name = "_lstSearchUD_3"
         Me._lstSearchUD_3.Parent = Me
-        Me._lstSearchUD_3.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_3.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_3.ScrollTips = False
         Me._lstSearchUD_3.Size = New System.Drawing.Size(49, 27)
         Me._lstSearchUD_3.TabIndex = 132

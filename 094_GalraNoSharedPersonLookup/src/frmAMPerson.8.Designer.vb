@@ -9,7 +9,7 @@ Partial Class frmAMPerson
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmAMPerson))
         _lstSearchUD_2.Name = "_lstSearchUD_2"
         _lstSearchUD_2.Parent = Me
-        _lstSearchUD_2.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.cellLeft
+        _lstSearchUD_2.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         _lstSearchUD_2.ScrollTips = False
         Me._lstSearchUD_2.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_2.TabIndex = 131
@@ -26,7 +26,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_1.Location = New System.Drawing.Point(299, 558)
         Me._lstSearchUD_1.Name = "_lstSearchUD_1"
         _lstSearchUD_1.Parent = Me
-        _lstSearchUD_1.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.cellLeft
+        _lstSearchUD_1.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         _lstSearchUD_1.ScrollTips = False
         Me._lstSearchUD_1.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_1.TabIndex = 130
@@ -43,7 +43,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_0.Location = New System.Drawing.Point(239, 563)
         Me._lstSearchUD_0.Name = "_lstSearchUD_0"
         _lstSearchUD_0.Parent = Me
-        _lstSearchUD_0.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.cellLeft
+        _lstSearchUD_0.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         _lstSearchUD_0.ScrollTips = False
         Me._lstSearchUD_0.Size = New System.Drawing.Size(49, 27)
         Me._lstSearchUD_0.TabIndex = 129
@@ -825,7 +825,7 @@ Partial Class frmAMPerson
         Me.cboSecAddressType.BulkUpdate = False
         Me.cboSecAddressType.CalledFromTasking = False
         Me.cboSecAddressType.CheckList = False
-        Me.cboSecAddressType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ComboStyleDropdownList
+        Me.cboSecAddressType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboSecAddressType.GrandeItemList = False
     End Sub
 

@@ -173,81 +173,81 @@ Partial Friend Class frmAMPerson
 
         With oTrans(1).Procedure
             .ProcedureName = "ng_add_patient"
-            .AddParmVar("pi_enterprise_id", gcMisc.EnterpriseID, ngODBCTypeInteger)
-            .AddParmVar("pi_practice_id", gcMisc.PracticeID, ngODBCTypeInteger)
-            .AddParmVar("pi_site_id", gcMisc.SiteID, ngODBCTypeInteger)
-            .AddParmVar("pio_person_id", msPersonID, ngODBCTypeInteger)
+            .AddParmVar("pi_enterprise_id", gcMisc.EnterpriseID, TransTypeFormat.mmFormatInt)
+            .AddParmVar("pi_practice_id", gcMisc.PracticeID, TransTypeFormat.mmFormatInt)
+            .AddParmVar("pi_site_id", gcMisc.SiteID, TransTypeFormat.mmFormatInt)
+            .AddParmVar("pio_person_id", msPersonID, TransTypeFormat.mmFormatInt)
             ' ParmCount - 1 is the parameter just added, so pio_person_id becomes output and
             ' the new ID can be read back after execution.
             .Parm(.ParmCount - 1).ParmDirection = ParmDirection.ngParmOutput
-            .AddParmObject("pi_last_name", txtLast, ngODBCTypeString)
-            .AddParmObject("pi_first_name", txtFirst, ngODBCTypeString)
-            .AddParmObject("pi_address_line_1", txtAddress1(0), ngODBCTypeString)
-            .AddParmObject("pi_address_line_2", txtAddress2(0), ngODBCTypeString)
-            .AddParmObject("pi_city", txtCity(0), ngODBCTypeString)
-            .AddParmObject("pi_state", cboState(0), ngODBCTypeString)
-            .AddParmObject("pi_zip", txtZip(0), ngODBCTypeString)
-            .AddParmVar("pi_user_id", gcMisc.User, ngODBCTypeNumeric)
+            .AddParmObject("pi_last_name", txtLast, TransTypeFormat.mmFormatText)
+            .AddParmObject("pi_first_name", txtFirst, TransTypeFormat.mmFormatText)
+            .AddParmObject("pi_address_line_1", txtAddress1(0), TransTypeFormat.mmFormatText)
+            .AddParmObject("pi_address_line_2", txtAddress2(0), TransTypeFormat.mmFormatText)
+            .AddParmObject("pi_city", txtCity(0), TransTypeFormat.mmFormatText)
+            .AddParmObject("pi_state", cboState(0), TransTypeFormat.mmFormatText)
+            .AddParmObject("pi_zip", txtZip(0), TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_user_id", gcMisc.User, TransTypeFormat.mmFormatInt)
             ' This is 0 when time zones are disabled. Otherwise it is the server reference ID
             ' read above, not a timestamp.
-            .AddParmVar("pi_create_timestamp_tz", lTimeZoneRefId, ngODBCTypeNumeric)
-            .AddParmObject("pi_date_of_birth", txtBirthDate, ngODBCTypeDate)
+            .AddParmVar("pi_create_timestamp_tz", lTimeZoneRefId, TransTypeFormat.mmFormatInt)
+            .AddParmObject("pi_date_of_birth", txtBirthDate, TransTypeFormat.mmFormatDate)
 
             If bAddingPerson Then
                 ' "N" sends the full person record. The else branch sends "Y" for an existing
                 ' person, and the person fields are then bound as null so both branches supply
                 ' the same parameter names.
-                .AddParmVar("pi_add_patient_only_ind", "N", ngODBCTypeInteger)
-                .AddParmObject("pi_prior_last_name", txtPrev, ngODBCTypeString)
-                .AddParmObject("pi_middle_name", txtMiddle, ngODBCTypeString)
-                .AddParmObject("pi_country_id", cboCountry(0), ngODBCTypeString)
-                .AddParmObject("pi_county_id", cboCounty(0), ngODBCTypeString)
-                .AddParmVar("pi_country", cboCountry(0).Text, ngODBCTypeString)
-                .AddParmVar("pi_county", cboCounty(0).Text, ngODBCTypeString)
-                .AddParmObject("pi_home_phone", txtContactPhone(0), ngODBCTypeString)
-                .AddParmObject("pi_sec_address_line_1", txtAddress1(1), ngODBCTypeString)
-                .AddParmObject("pi_sec_address_line_2", txtAddress2(1), ngODBCTypeString)
-                .AddParmObject("pi_sec_city", txtCity(1), ngODBCTypeString)
-                .AddParmObject("pi_sec_state", cboState(1), ngODBCTypeString)
-                .AddParmObject("pi_sec_zip", txtZip(1), ngODBCTypeString)
-                .AddParmObject("pi_sec_country_id", cboCountry(1), ngODBCTypeString)
-                .AddParmObject("pi_sec_county_id", cboCounty(1), ngODBCTypeString)
-                .AddParmVar("pi_sec_country", cboCountry(1).Text, ngODBCTypeString)
-                .AddParmVar("pi_sec_county", cboCounty(1).Text, ngODBCTypeString)
-                .AddParmObject("pi_sec_home_phone", txtContactPhone(3), ngODBCTypeString)
-                .AddParmObject("pi_day_phone", txtContactPhone(1), ngODBCTypeString)
-                .AddParmObject("pi_day_phone_ext", txtContactExt(1), ngODBCTypeString)
-                .AddParmObject("pi_alt_phone", txtContactPhone(2), ngODBCTypeString)
-                .AddParmObject("pi_alt_phone_ext", txtContactExt(2), ngODBCTypeString)
-                .AddParmObject("pi_int_home_phone", txtIntHomePhone, ngODBCTypeString)
-                .AddParmObject("pi_int_work_phone", txtIntWorkPhone, ngODBCTypeString)
-                .AddParmObject("pi_int_zip", txtIntZip, ngODBCTypeString)
-                .AddParmObject("pi_sex", cboSex, ngODBCTypeString)
-                .AddParmObject("pi_ssn", txtSSN, ngODBCTypeString)
-                .AddParmObject("pi_marital_status", cboMrtlStat, ngODBCTypeString)
-                .AddParmObject("pi_expired_ind", chkExpired, ngODBCTypeString)
-                .AddParmObject("pi_expired_date", txtExpDate, ngODBCTypeDate)
-                .AddParmVar("pi_address_type", cboAddressType.Text, ngODBCTypeString)
-                .AddParmObject("pi_address_type_id", cboAddressType, ngODBCTypeString)
-                .AddParmObject("pi_smoker_ind", chkSmoker, ngODBCTypeString)
-                .AddParmObject("pi_veteran_ind", chkVet, ngODBCTypeString)
+                .AddParmVar("pi_add_patient_only_ind", "N", TransTypeFormat.mmFormatInt)
+                .AddParmObject("pi_prior_last_name", txtPrev, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_middle_name", txtMiddle, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_country_id", cboCountry(0), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_county_id", cboCounty(0), TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_country", cboCountry(0).Text, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_county", cboCounty(0).Text, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_home_phone", txtContactPhone(0), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_address_line_1", txtAddress1(1), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_address_line_2", txtAddress2(1), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_city", txtCity(1), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_state", cboState(1), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_zip", txtZip(1), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_country_id", cboCountry(1), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_county_id", cboCounty(1), TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_country", cboCountry(1).Text, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_county", cboCounty(1).Text, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_home_phone", txtContactPhone(3), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_day_phone", txtContactPhone(1), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_day_phone_ext", txtContactExt(1), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_alt_phone", txtContactPhone(2), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_alt_phone_ext", txtContactExt(2), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_int_home_phone", txtIntHomePhone, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_int_work_phone", txtIntWorkPhone, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_int_zip", txtIntZip, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sex", cboSex, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_ssn", txtSSN, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_marital_status", cboMrtlStat, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_expired_ind", chkExpired, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_expired_date", txtExpDate, TransTypeFormat.mmFormatDate)
+                .AddParmVar("pi_address_type", cboAddressType.Text, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_address_type_id", cboAddressType, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_smoker_ind", chkSmoker, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_veteran_ind", chkVet, TransTypeFormat.mmFormatText)
                 If gcODBC.GetPracticePref(PreferenceKeyID.ngPrefChannelPreference, False) Then
-                    .AddParmObject("pi_email_ind", chkEmail, ngODBCTypeString)
-                    .AddParmObject("pi_phone_ind", chkPhoneCall, ngODBCTypeString)
-                    .AddParmObject("pi_portal_ind", chkPortal, ngODBCTypeString)
-                    .AddParmObject("pi_sms_ind", chkSMS, ngODBCTypeString)
-                    .AddParmObject("pi_voice_ind", chkVoice, ngODBCTypeString)
-                    .AddParmObject("pi_optout_ind", chkOptOut, ngODBCTypeString)
+                    .AddParmObject("pi_email_ind", chkEmail, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_phone_ind", chkPhoneCall, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_portal_ind", chkPortal, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_sms_ind", chkSMS, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_voice_ind", chkVoice, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_optout_ind", chkOptOut, TransTypeFormat.mmFormatText)
                     'RRDCNGM-21296 Start
                     If msNumOfNoticPrefchecked > 0 Then
-                        .AddParmVar("pi_notific_pref_ind", "Y", ngODBCTypeString)
+                        .AddParmVar("pi_notific_pref_ind", "Y", TransTypeFormat.mmFormatText)
                     End If
                     'RRDCNGM-21296 End
                 End If
 
-                .AddParmVar("pi_language", cboLang.Text, ngODBCTypeString)
-                .AddParmVar("pi_religion", cboReligion.Text, ngODBCTypeString)
-                .AddParmVar("pi_church", cboChurch.Text, ngODBCTypeString)
+                .AddParmVar("pi_language", cboLang.Text, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_religion", cboReligion.Text, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_church", cboChurch.Text, TransTypeFormat.mmFormatText)
 
                 If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.CCDSingleMultiCode, False) Then
                     ' In a multi-select list, setting SelectedIndex for each selected item
@@ -283,8 +283,8 @@ Partial Friend Class frmAMPerson
 
                     Next
 
-                    .AddParmVar("pi_race", selectedRaceCode, ngODBCTypeString)
-                    .AddParmObject("pi_race_id", cboRace, ngODBCTypeString)
+                    .AddParmVar("pi_race", selectedRaceCode, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_race_id", cboRace, TransTypeFormat.mmFormatText)
                 ElseIf gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.CCDSingleMultiCode, False) Then
                     Dim selectedRaceCode As String = String.Empty
 
@@ -296,55 +296,55 @@ Partial Friend Class frmAMPerson
 
                     Next
 
-                    .AddParmVar("pi_race", selectedRaceCode, ngODBCTypeString)
-                    .AddParmObject("pi_race_id", cboUDS(5), ngODBCTypeString)
+                    .AddParmVar("pi_race", selectedRaceCode, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_race_id", cboUDS(5), TransTypeFormat.mmFormatText)
                 End If
 
                 ' BaseEthnicity takes precedence over the UDS list. When neither is set,
                 ' neither ethnicity parameter is added.
                 If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.BaseEthnicity, False) Then
-                    .AddParmVar("pi_ethnicity", cboEthnicity.Text, ngODBCTypeString)
-                    .AddParmObject("pi_ethnicity_id", cboEthnicity, ngODBCTypeString)
+                    .AddParmVar("pi_ethnicity", cboEthnicity.Text, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_ethnicity_id", cboEthnicity, TransTypeFormat.mmFormatText)
                     'Bug#54480 - When CCD Single-Multi code not used, ethnicity should be updated from UDS
                 ElseIf gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UDSEthnicity, False) Then
-                    .AddParmVar("pi_ethnicity", cboUDS(6).Text, ngODBCTypeString)
-                    .AddParmObject("pi_ethnicity_id", cboUDS(6), ngODBCTypeString)
+                    .AddParmVar("pi_ethnicity", cboUDS(6).Text, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_ethnicity_id", cboUDS(6), TransTypeFormat.mmFormatText)
                 End If
 
-                .AddParmObject("pi_language_id", cboLang, ngODBCTypeString)
-                .AddParmObject("pi_religion_id", cboReligion, ngODBCTypeString)
-                .AddParmObject("pi_church_id", cboChurch, ngODBCTypeString)
-                .AddParmVar("pi_sec_address_type", cboSecAddressType.Text, ngODBCTypeString)
-                .AddParmObject("pi_sec_address_type_id", cboSecAddressType, ngODBCTypeString)
-                .AddParmVar("pi_primarycare_prov_id", msPrimaryCare, ngODBCTypeString)
-                .AddParmVar("pi_primarycare_prov_name", txtPCP.Text, ngODBCTypeString)
-                .AddParmVar("pi_primary_dental_prov_id", msPrimaryDental, ngODBCTypeString)
-                .AddParmVar("pi_primary_dental_prov_name", txtPDP.Text, ngODBCTypeString)
-                .AddParmVar("pi_other_id_number", txtOtherIDNbr, ngODBCTypeString)
-                .AddParmVar("pi_image_id", msImageID, ngODBCTypeString)
-                .AddParmObject("pi_student_status", cboStudStat, ngODBCTypeString)
-                .AddParmObject("pi_email_address", txtContactEmail, ngODBCTypeString)
-                .AddParmObject("pi_nickname", txtNickname, ngODBCTypeString)
-                .AddParmObject("pi_home_phone_comment", txtContactComment(0), ngODBCTypeString)
-                .AddParmObject("pi_day_phone_comment", txtContactComment(1), ngODBCTypeString)
-                .AddParmObject("pi_alt_phone_comment", txtContactComment(2), ngODBCTypeString)
-                .AddParmObject("pi_sec_home_phone_comment", txtContactComment(3), ngODBCTypeString)
-                .AddParmObject("pi_email_address_comment", txtContactComment(4), ngODBCTypeString)
-                .AddParmObject("pi_contact_alert_ind", chkContactSysAlert, ngODBCTypeString)
-                .AddParmObject("pi_contact_pref_id", cboContactPref, ngODBCTypeString)
-                .AddParmVar("pi_contact_pref_desc", cboContactPref.Text, ngODBCTypeString)
+                .AddParmObject("pi_language_id", cboLang, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_religion_id", cboReligion, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_church_id", cboChurch, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_address_type", cboSecAddressType.Text, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_address_type_id", cboSecAddressType, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_primarycare_prov_id", msPrimaryCare, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_primarycare_prov_name", txtPCP.Text, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_primary_dental_prov_id", msPrimaryDental, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_primary_dental_prov_name", txtPDP.Text, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_other_id_number", txtOtherIDNbr, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_image_id", msImageID, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_student_status", cboStudStat, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_email_address", txtContactEmail, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_nickname", txtNickname, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_home_phone_comment", txtContactComment(0), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_day_phone_comment", txtContactComment(1), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_alt_phone_comment", txtContactComment(2), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_sec_home_phone_comment", txtContactComment(3), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_email_address_comment", txtContactComment(4), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_contact_alert_ind", chkContactSysAlert, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_contact_pref_id", cboContactPref, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_contact_pref_desc", cboContactPref.Text, TransTypeFormat.mmFormatText)
                 '125840 not sure what this parmvar is for
-                .AddParmVar("pi_alt_phone_desc", Nothing, ngODBCTypeString)
-                .AddParmObject("pi_prefix_id", cboPrefix, ngODBCTypeString)
-                .AddParmVar("pi_prefix", cboPrefix.Text, ngODBCTypeString)
-                .AddParmObject("pi_suffix_id", cboSuffix, ngODBCTypeString)
-                .AddParmVar("pi_suffix", cboSuffix.Text, ngODBCTypeString)
+                .AddParmVar("pi_alt_phone_desc", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_prefix_id", cboPrefix, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_prefix", cboPrefix.Text, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_suffix_id", cboSuffix, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_suffix", cboSuffix.Text, TransTypeFormat.mmFormatText)
 
                 '#54660 Create SQL Parms for adding MmN and BM name to patient database table
-                .AddParmObject("pi_mothers_maiden_name", txtMothersMaidenName, ngODBCTypeString)
-                .AddParmObject("pi_birth_mothers_lname", txtBirthMothersLName, ngODBCTypeString)
-                .AddParmObject("pi_birth_mothers_fname", txtBirthMothersFName, ngODBCTypeString)
-                .AddParmObject("pi_birth_mothers_mname", txtBirthMothersMName, ngODBCTypeString)
+                .AddParmObject("pi_mothers_maiden_name", txtMothersMaidenName, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_birth_mothers_lname", txtBirthMothersLName, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_birth_mothers_fname", txtBirthMothersFName, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_birth_mothers_mname", txtBirthMothersMName, TransTypeFormat.mmFormatText)
                 '#54660
                 For iClntDefIndex = 0 To cmdContact.Count - 1
                     'pt #161751
@@ -386,97 +386,97 @@ Partial Friend Class frmAMPerson
                     End If
                 Next
 
-                .AddParmVar("pi_contact_seq", sContacts, ngODBCTypeInteger)
+                .AddParmVar("pi_contact_seq", sContacts, TransTypeFormat.mmFormatInt)
             Else
                 ' For an existing person, only the patient is added. Prefix, suffix and the
                 ' channel checkboxes are still bound from their controls, while everything
                 ' else is null.
-                .AddParmVar("pi_prior_last_name", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_middle_name", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_country_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_county_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_country", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_county", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_home_phone", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_address_line_1", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_address_line_2", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_city", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_state", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_zip", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_country_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_county_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_country", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_county", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_home_phone", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_day_phone", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_day_phone_ext", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_alt_phone", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_alt_phone_ext", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_int_home_phone", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_int_work_phone", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_int_zip", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sex", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_ssn", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_marital_status", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_expired_ind", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_expired_date", vbNullString, ngODBCTypeDate)
-                .AddParmVar("pi_smoker_ind", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_veteran_ind", vbNullString, ngODBCTypeString)
+                .AddParmVar("pi_prior_last_name", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_middle_name", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_country_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_county_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_country", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_county", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_home_phone", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_address_line_1", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_address_line_2", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_city", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_state", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_zip", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_country_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_county_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_country", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_county", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_home_phone", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_day_phone", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_day_phone_ext", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_alt_phone", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_alt_phone_ext", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_int_home_phone", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_int_work_phone", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_int_zip", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sex", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_ssn", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_marital_status", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_expired_ind", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_expired_date", vbNullString, TransTypeFormat.mmFormatDate)
+                .AddParmVar("pi_smoker_ind", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_veteran_ind", vbNullString, TransTypeFormat.mmFormatText)
                 If gcODBC.GetPracticePref(PreferenceKeyID.ngPrefChannelPreference, False) Then
-                    .AddParmObject("pi_email_ind", chkEmail, ngODBCTypeString)
-                    .AddParmObject("pi_phone_ind", chkPhoneCall, ngODBCTypeString)
-                    .AddParmObject("pi_portal_ind", chkPortal, ngODBCTypeString)
-                    .AddParmObject("pi_sms_ind", chkSMS, ngODBCTypeString)
-                    .AddParmObject("pi_voice_ind", chkVoice, ngODBCTypeString)
-                    .AddParmObject("pi_optout_ind", chkOptOut, ngODBCTypeString)
+                    .AddParmObject("pi_email_ind", chkEmail, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_phone_ind", chkPhoneCall, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_portal_ind", chkPortal, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_sms_ind", chkSMS, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_voice_ind", chkVoice, TransTypeFormat.mmFormatText)
+                    .AddParmObject("pi_optout_ind", chkOptOut, TransTypeFormat.mmFormatText)
                     'RRDCNGM-21296 Start
                     If msNumOfNoticPrefchecked > 0 Then
-                        .AddParmVar("pi_notific_pref_ind", "Y", ngODBCTypeString)
+                        .AddParmVar("pi_notific_pref_ind", "Y", TransTypeFormat.mmFormatText)
                     End If
                     'RRDCNGM-21296 End
                 End If
-                .AddParmVar("pi_race", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_language", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_religion", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_church", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_ethnicity", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_race_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_language_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_religion_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_church_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_ethnicity_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_primarycare_prov_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_primarycare_prov_name", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_primary_dental_prov_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_primary_dental_prov_name", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_other_id_number", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_image_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_student_status", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_email_address", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_nickname", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_home_phone_comment", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_day_phone_comment", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_alt_phone_comment", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_sec_home_phone_comment", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_email_address_comment", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_contact_alert_ind", vbNullString, ngODBCTypeString)
-                .AddParmObject("pi_prefix_id", cboPrefix, ngODBCTypeString)
-                .AddParmObject("pi_suffix_id", cboSuffix, ngODBCTypeString)
-                .AddParmVar("pi_contact_pref_id", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_contact_pref_desc", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_alt_phone_desc", vbNullString, ngODBCTypeString)
-                .AddParmVar("pi_contact_seq", vbNullString, ngODBCTypeString)
+                .AddParmVar("pi_race", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_language", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_religion", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_church", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_ethnicity", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_race_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_language_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_religion_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_church_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_ethnicity_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_primarycare_prov_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_primarycare_prov_name", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_primary_dental_prov_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_primary_dental_prov_name", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_other_id_number", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_image_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_student_status", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_email_address", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_nickname", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_home_phone_comment", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_day_phone_comment", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_alt_phone_comment", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_sec_home_phone_comment", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_email_address_comment", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_contact_alert_ind", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_prefix_id", cboPrefix, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_suffix_id", cboSuffix, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_contact_pref_id", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_contact_pref_desc", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_alt_phone_desc", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_contact_seq", vbNullString, TransTypeFormat.mmFormatText)
                 '#54660 Create SQL Parms for adding MmN and BM name to patient database table
-                .AddParmObject("pi_mothers_maiden_name", vbNullString, ngODBCTypeString)
-                .AddParmObject("pi_birth_mothers_lname", vbNullString, ngODBCTypeString)
-                .AddParmObject("pi_birth_mothers_fname", vbNullString, ngODBCTypeString)
-                .AddParmObject("pi_birth_mothers_mname", vbNullString, ngODBCTypeString)
+                .AddParmObject("pi_mothers_maiden_name", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_birth_mothers_lname", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_birth_mothers_fname", vbNullString, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_birth_mothers_mname", vbNullString, TransTypeFormat.mmFormatText)
                 '#54660
-                .AddParmVar("pi_add_patient_only_ind", "Y", ngODBCTypeInteger)
+                .AddParmVar("pi_add_patient_only_ind", "Y", TransTypeFormat.mmFormatInt)
             End If
 
 
-            .AddParmVar("pi_print_stmt_ind", "Y", ngODBCTypeInteger)
+            .AddParmVar("pi_print_stmt_ind", "Y", TransTypeFormat.mmFormatInt)
 
             ' An MRN from the external MPI is used only when QRF is off. An empty value or "0"
             ' aborts with msPersonID cleared and the function returns False.
@@ -486,8 +486,8 @@ Partial Friend Class frmAMPerson
                     msPersonID = vbNullString
                     GoTo PROC_Exit
                 End If
-                .AddParmVar("pio_med_rec_nbr", sMedRecNbr, ngODBCTypeInteger)
-                If gcODBC.DBMS = ngODBCOracle Then
+                .AddParmVar("pio_med_rec_nbr", sMedRecNbr, TransTypeFormat.mmFormatInt)
+                If gcODBC.DBMS = DBMSList.ngOracle Then
                     .Parm(.ParmCount).ParmDirection = ParmDirection.ngParmOutput
                 End If
             ElseIf gcODBC.GetPracticePref(PreferenceKeyID.Sienna43PrefCompany, False) <> vbNullString Then
@@ -498,148 +498,148 @@ Partial Friend Class frmAMPerson
                     msPersonID = vbNullString
                     GoTo PROC_Exit
                 End If
-                .AddParmVar("pio_med_rec_nbr", sMedRecNbr, ngODBCTypeInteger)
-                If gcODBC.DBMS = ngODBCOracle Then
+                .AddParmVar("pio_med_rec_nbr", sMedRecNbr, TransTypeFormat.mmFormatInt)
+                If gcODBC.DBMS = DBMSList.ngOracle Then
                     .Parm(.ParmCount).ParmDirection = ParmDirection.ngParmOutput
                 End If
             Else
                 ' Otherwise no MRN value is passed in.
-                .AddParmVar("pio_med_rec_nbr", Nothing, ngODBCTypeInteger)
-                If gcODBC.DBMS = ngODBCOracle Then
+                .AddParmVar("pio_med_rec_nbr", Nothing, TransTypeFormat.mmFormatInt)
+                If gcODBC.DBMS = DBMSList.ngOracle Then
                     .Parm(.ParmCount).ParmDirection = ParmDirection.ngParmOutput
                 End If
             End If
-            .AddParmVar("pi_first_office_enc_date", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_last_office_enc_date", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_next_office_enc_date", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_pharmacy_code_1_id", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_pharmacy_code_2_id", Nothing, ngODBCTypeString)
+            .AddParmVar("pi_first_office_enc_date", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_last_office_enc_date", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_next_office_enc_date", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_pharmacy_code_1_id", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_pharmacy_code_2_id", Nothing, TransTypeFormat.mmFormatText)
             'pi_default_location_id will be selected value of the combo box
             If Me.cboImmuneHomeLocation.SelectedIndex <> -1 Then
                 sLocationId = Me.cboImmuneHomeLocation.SelectedItems(0).TagVariant.ToString()
             End If
-            .AddParmVar("pi_default_location_id", sLocationId, ngODBCTypeString)
-            .AddParmVar("pi_privacy_level", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_suppress_billing_ind", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_preferred_provider_id", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_financial_class", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_guar_id", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_guar_type", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_contact_person_id", Nothing, ngODBCTypeString)
+            .AddParmVar("pi_default_location_id", sLocationId, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_privacy_level", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_suppress_billing_ind", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_preferred_provider_id", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_financial_class", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_guar_id", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_guar_type", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_contact_person_id", Nothing, TransTypeFormat.mmFormatText)
 
-            .AddParmVar("pi_user_defined1", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_user_defined2", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_user_defined3", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_user_defined4", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_user_defined5", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_user_defined6", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_user_defined7", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_user_defined8", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_last_letter_date", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_rendering_prov_id", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_co_managed_ind", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_co_managed_prov_id", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_mrkt_plan_id", sMarketingPlanID, ngODBCTypeString)
-            .AddParmVar("pi_mrkt_source_id", sMarketingSourceID, ngODBCTypeString)
-            .AddParmVar("pi_mrkt_source_type", sMarketingSourceType, ngODBCTypeString)
-            .AddParmVar("pi_mrkt_comments", sMarketingComments, ngODBCTypeString)
-            .AddParmVar("pi_mrkt_details", sMarketingDetails, ngODBCTypeString)
-            .AddParmVar("pi_referring_prov_id", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_last_print_statement_date", Nothing, ngODBCTypeString)
-            .AddParmVar("pi_external_id", Nothing, ngODBCTypeString)
+            .AddParmVar("pi_user_defined1", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_user_defined2", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_user_defined3", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_user_defined4", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_user_defined5", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_user_defined6", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_user_defined7", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_user_defined8", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_last_letter_date", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_rendering_prov_id", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_co_managed_ind", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_co_managed_prov_id", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_mrkt_plan_id", sMarketingPlanID, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_mrkt_source_id", sMarketingSourceID, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_mrkt_source_type", sMarketingSourceType, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_mrkt_comments", sMarketingComments, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_mrkt_details", sMarketingDetails, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_referring_prov_id", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_last_print_statement_date", Nothing, TransTypeFormat.mmFormatText)
+            .AddParmVar("pi_external_id", Nothing, TransTypeFormat.mmFormatText)
             ' The privacy notice fields are sent only when privacy data was edited. Otherwise
             ' they are passed as null.
             If mbPrivacyDirty Then
-                .AddParmObject("pi_privacy_notice_code_id", cboNotice, ngODBCTypeString)
-                .AddParmObject("pi_privacy_notice_issued", txtNoticeSent, ngODBCTypeDate)
-                .AddParmObject("pi_privacy_notice_received", txtNoticeReceived, ngODBCTypeDate)
-                .AddParmObject("pi_privacy_notice_notes", txtNoticeNotes, ngODBCTypeString)
+                .AddParmObject("pi_privacy_notice_code_id", cboNotice, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_privacy_notice_issued", txtNoticeSent, TransTypeFormat.mmFormatDate)
+                .AddParmObject("pi_privacy_notice_received", txtNoticeReceived, TransTypeFormat.mmFormatDate)
+                .AddParmObject("pi_privacy_notice_notes", txtNoticeNotes, TransTypeFormat.mmFormatText)
             Else
-                .AddParmVar("pi_privacy_notice_code_id", Nothing, ngODBCTypeString)
-                .AddParmVar("pi_privacy_notice_issued", Nothing, ngODBCTypeDate)
-                .AddParmVar("pi_privacy_notice_received", Nothing, ngODBCTypeDate)
-                .AddParmVar("pi_privacy_notice_notes", Nothing, ngODBCTypeString)
+                .AddParmVar("pi_privacy_notice_code_id", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_privacy_notice_issued", Nothing, TransTypeFormat.mmFormatDate)
+                .AddParmVar("pi_privacy_notice_received", Nothing, TransTypeFormat.mmFormatDate)
+                .AddParmVar("pi_privacy_notice_notes", Nothing, TransTypeFormat.mmFormatText)
             End If
             If mbUDSDirty Then
-                .AddParmObject("pi_uds_homeless_status_id", cboUDS(0), ngODBCTypeString)
+                .AddParmObject("pi_uds_homeless_status_id", cboUDS(0), TransTypeFormat.mmFormatText)
                 ' Oracle and other databases use different parameter names for migrant worker
                 ' status and primary medical coverage. Each name must match the procedure on
                 ' that DBMS.
-                If gcODBC.DBMS = ngODBCOracle Then
-                    .AddParmObject("pi_UDS_MIG_WORKER_STATUS_ID", cboUDS(1), ngODBCTypeString)
+                If gcODBC.DBMS = DBMSList.ngOracle Then
+                    .AddParmObject("pi_UDS_MIG_WORKER_STATUS_ID", cboUDS(1), TransTypeFormat.mmFormatText)
                 Else
-                    .AddParmObject("pi_uds_migrant_wkr_status_id", cboUDS(1), ngODBCTypeString)
+                    .AddParmObject("pi_uds_migrant_wkr_status_id", cboUDS(1), TransTypeFormat.mmFormatText)
                 End If
-                .AddParmObject("pi_uds_language_barrier_id", cboUDS(2), ngODBCTypeString)
+                .AddParmObject("pi_uds_language_barrier_id", cboUDS(2), TransTypeFormat.mmFormatText)
                 ' The coverage ID comes from column 0 of the current search row, and only when
                 ' the search box has text. Otherwise it is null.
                 If (Len(txtSearchUDS.Text) > 0) Then
-                    If gcODBC.DBMS = ngODBCOracle Then
-                        .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", mcUDSPrimaryMedCovSearch.TextMatrix(mcUDSPrimaryMedCovSearch.ListIndex, 0), ngODBCTypeString)
+                    If gcODBC.DBMS = DBMSList.ngOracle Then
+                        .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", mcUDSPrimaryMedCovSearch.TextMatrix(mcUDSPrimaryMedCovSearch.ListIndex, 0), TransTypeFormat.mmFormatText)
                     Else
-                        .AddParmVar("pi_uds_primary_med_coverage_id", mcUDSPrimaryMedCovSearch.TextMatrix(mcUDSPrimaryMedCovSearch.ListIndex, 0), ngODBCTypeString)
+                        .AddParmVar("pi_uds_primary_med_coverage_id", mcUDSPrimaryMedCovSearch.TextMatrix(mcUDSPrimaryMedCovSearch.ListIndex, 0), TransTypeFormat.mmFormatText)
                     End If
                 Else
-                    If gcODBC.DBMS = ngODBCOracle Then
-                        .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", Nothing, ngODBCTypeString)
+                    If gcODBC.DBMS = DBMSList.ngOracle Then
+                        .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", Nothing, TransTypeFormat.mmFormatText)
                     Else
-                        .AddParmVar("pi_uds_primary_med_coverage_id", Nothing, ngODBCTypeString)
+                        .AddParmVar("pi_uds_primary_med_coverage_id", Nothing, TransTypeFormat.mmFormatText)
                     End If
                 End If
-                .AddParmObject("pi_uds_pub_hsng_pri_care_id", cboUDS(3), ngODBCTypeString)
-                .AddParmObject("pi_uds_school_hlth_ctr_id", cboUDS(4), ngODBCTypeString)
-                .AddParmObject("pi_self_pay", chkSelfPay, ngODBCTypeString)
-                .AddParmObject("pi_uds_tribal_affiliation_id", cboUDS(7), ngODBCTypeString)
-                .AddParmObject("pi_uds_blood_quantum_id", cboUDS(8), ngODBCTypeString)
-                .AddParmObject("pi_uds_veteran_status", cboUDS(9), ngODBCTypeString)
-                .AddParmObject("pi_uds_consent_to_treat", chkConsentToTreat, ngODBCTypeString)
-                .AddParmObject("pi_uds_ihs_elig_status_id", cboUDS(10), ngODBCTypeString)
+                .AddParmObject("pi_uds_pub_hsng_pri_care_id", cboUDS(3), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_school_hlth_ctr_id", cboUDS(4), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_self_pay", chkSelfPay, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_tribal_affiliation_id", cboUDS(7), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_blood_quantum_id", cboUDS(8), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_veteran_status", cboUDS(9), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_consent_to_treat", chkConsentToTreat, TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_ihs_elig_status_id", cboUDS(10), TransTypeFormat.mmFormatText)
 
                 'Certification
-                .AddParmObject("pi_uds_tribal_class_id", cboUDS(11), ngODBCTypeString)
-                .AddParmObject("pi_uds_decendancy_id", cboUDS(12), ngODBCTypeString)
-                .AddParmObject("pi_uds_consent_to_treat_date", txtConsentToTreatDate, ngODBCTypeDate)
+                .AddParmObject("pi_uds_tribal_class_id", cboUDS(11), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_decendancy_id", cboUDS(12), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_consent_to_treat_date", txtConsentToTreatDate, TransTypeFormat.mmFormatDate)
             Else
-                .AddParmVar("pi_uds_homeless_status_id", Nothing, ngODBCTypeString)
-                If gcODBC.DBMS = ngODBCOracle Then
-                    .AddParmVar("pi_UDS_MIG_WORKER_STATUS_ID", Nothing, ngODBCTypeString)
+                .AddParmVar("pi_uds_homeless_status_id", Nothing, TransTypeFormat.mmFormatText)
+                If gcODBC.DBMS = DBMSList.ngOracle Then
+                    .AddParmVar("pi_UDS_MIG_WORKER_STATUS_ID", Nothing, TransTypeFormat.mmFormatText)
                 Else
-                    .AddParmVar("pi_uds_migrant_wkr_status_id", Nothing, ngODBCTypeString)
+                    .AddParmVar("pi_uds_migrant_wkr_status_id", Nothing, TransTypeFormat.mmFormatText)
                 End If
-                .AddParmVar("pi_uds_language_barrier_id", Nothing, ngODBCTypeString)
-                If gcODBC.DBMS = ngODBCOracle Then
-                    .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", Nothing, ngODBCTypeString)
+                .AddParmVar("pi_uds_language_barrier_id", Nothing, TransTypeFormat.mmFormatText)
+                If gcODBC.DBMS = DBMSList.ngOracle Then
+                    .AddParmVar("pi_UDS_PRIM_MED_COVERAGE_ID", Nothing, TransTypeFormat.mmFormatText)
                 Else
-                    .AddParmVar("pi_uds_primary_med_coverage_id", Nothing, ngODBCTypeString)
+                    .AddParmVar("pi_uds_primary_med_coverage_id", Nothing, TransTypeFormat.mmFormatText)
                 End If
-                .AddParmVar("pi_uds_pub_hsng_pri_care_id", Nothing, ngODBCTypeString)
-                .AddParmVar("pi_uds_school_hlth_ctr_id", Nothing, ngODBCTypeString)
-                .AddParmVar("pi_self_pay", Nothing, ngODBCTypeString)
-                .AddParmVar("pi_uds_race_id", Nothing, ngODBCTypeString)
-                .AddParmVar("pi_uds_ethnicity_id", Nothing, ngODBCTypeString)
-                .AddParmVar("pi_uds_tribal_affiliation_id", Nothing, ngODBCTypeString)
-                .AddParmVar("pi_uds_blood_quantum_id", Nothing, ngODBCTypeString)
-                .AddParmVar("pi_uds_veteran_status", Nothing, ngODBCTypeString)
-                .AddParmVar("pi_uds_consent_to_treat", Nothing, ngODBCTypeString)
+                .AddParmVar("pi_uds_pub_hsng_pri_care_id", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_uds_school_hlth_ctr_id", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_self_pay", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_uds_race_id", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_uds_ethnicity_id", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_uds_tribal_affiliation_id", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_uds_blood_quantum_id", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_uds_veteran_status", Nothing, TransTypeFormat.mmFormatText)
+                .AddParmVar("pi_uds_consent_to_treat", Nothing, TransTypeFormat.mmFormatText)
                 ' Even when UDS data is unedited, IHS eligibility, tribal class, descendancy
                 ' and consent date are still read from their controls.
-                .AddParmObject("pi_uds_ihs_elig_status_id", cboUDS(10), ngODBCTypeString)
+                .AddParmObject("pi_uds_ihs_elig_status_id", cboUDS(10), TransTypeFormat.mmFormatText)
 
                 'Certification
-                .AddParmObject("pi_uds_tribal_class_id", cboUDS(11), ngODBCTypeString)
-                .AddParmObject("pi_uds_decendancy_id", cboUDS(12), ngODBCTypeString)
-                .AddParmObject("pi_uds_consent_to_treat_date", txtConsentToTreatDate, ngODBCTypeDate)
+                .AddParmObject("pi_uds_tribal_class_id", cboUDS(11), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_decendancy_id", cboUDS(12), TransTypeFormat.mmFormatText)
+                .AddParmObject("pi_uds_consent_to_treat_date", txtConsentToTreatDate, TransTypeFormat.mmFormatDate)
             End If
 
             ' tf 522805
             '41356  - put this back in because it's only one checkbox - putting in the location of msPrimaryCareID caused the form to
             'crash when trying to insert a patient unless the Primary Care field was clicked into.
             If mbEntChartInd And geSource <> Epm.Components.Misc.SourceApplication.Scheduling_Setup Then
-                .AddParmObject("pi_enterprise_chart_ind", chkEnterpriseChart, ngODBCTypeString)
+                .AddParmObject("pi_enterprise_chart_ind", chkEnterpriseChart, TransTypeFormat.mmFormatText)
             Else
-                .AddParmVar("pi_enterprise_chart_ind", Nothing, ngODBCTypeString)
+                .AddParmVar("pi_enterprise_chart_ind", Nothing, TransTypeFormat.mmFormatText)
             End If
-            .AddParmObject("pi_community_code_id", cboCommCode, ngODBCTypeString)
+            .AddParmObject("pi_community_code_id", cboCommCode, TransTypeFormat.mmFormatText)
 
             ' A known ID, existing or pre-generated, replaces "SELF" now. Otherwise null is
             ' sent and "SELF" is resolved after a successful insert.
@@ -647,9 +647,9 @@ Partial Friend Class frmAMPerson
                 msHOHID = msPersonID
             End If
             If msHOHID = "SELF" Then
-                .AddParmVar("pi_head_of_household_id", Nothing, ngODBCTypeString)
+                .AddParmVar("pi_head_of_household_id", Nothing, TransTypeFormat.mmFormatText)
             Else
-                .AddParmVar("pi_head_of_household_id", msHOHID, ngODBCTypeString)
+                .AddParmVar("pi_head_of_household_id", msHOHID, TransTypeFormat.mmFormatText)
             End If
 
         End With

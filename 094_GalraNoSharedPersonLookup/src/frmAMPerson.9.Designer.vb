@@ -227,7 +227,7 @@ Partial Class frmAMPerson
         Me._lstSearchUD_11.Location = New System.Drawing.Point(347, 729)
         Me._lstSearchUD_11.Name = "_lstSearchUD_11"
         Me._lstSearchUD_11.Parent = Me._vsView_0
-        Me._lstSearchUD_11.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AlignLeftTop
+        Me._lstSearchUD_11.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me._lstSearchUD_11.ScrollTips = False
         Me._lstSearchUD_11.Size = New System.Drawing.Size(41, 27)
         Me._lstSearchUD_11.TabIndex = 198

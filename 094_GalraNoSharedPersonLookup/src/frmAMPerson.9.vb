@@ -86,7 +86,7 @@ Partial Friend Class frmAMPerson
         GetExternalMPIMRN = String.Empty
         On Error GoTo ErrorHandler
 
-        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.mnExternalMPI Then
+        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal Then
 
             With gcEMPI
                 ' A SelectedIndex of 0 means no entry was picked from the index search, so no
@@ -316,7 +316,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         GetExternalMPIPatient = -1
-        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.mnExternalMPI Then
+        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal Then
             ' The Using block disposes the form once Go returns.
             Using frmPL As New frmPersonLookup
                 With frmPL

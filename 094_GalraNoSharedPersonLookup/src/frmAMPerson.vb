@@ -18,14 +18,14 @@ Imports Epm = GalraNo.Epm.Components
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class frmAMPerson
-    Inherits Core
+    Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents grpRelationshipInfo As System.Windows.Forms.GroupBox
     Friend WithEvents lstPatStatusDesignation As GalraNo.Epm.Components.ListBox.MITAREXListBox
-    Friend WithEvents ctlHelpPatientStatusDesignation As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlHelpPatientStatusDesignation As GalraNo.Epm.Components.UI.TALBETRAHelp
     Friend WithEvents panelNotificationPref As System.Windows.Forms.Panel
     Friend WithEvents grpImmunizationReg As System.Windows.Forms.GroupBox
 

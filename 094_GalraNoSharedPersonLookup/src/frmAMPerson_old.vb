@@ -485,7 +485,7 @@ Partial Friend Class frmAMPerson
             .ProcedureName = "ng_get_system_counter_nbr"
             ' The counter key joins the practice ID with "med_rec", so each practice counts its
             ' own numbers.
-            .AddParmVar("pi_counter_type", gcMisc.PracticeID & "med_rec", TransTypeFormat.Text)
+            .AddParmVar("pi_counter_type", gcMisc.PracticeID & "med_rec", TransTypeFormat.mmFormatText)
         End With
 
         Dim lErr As Short = gcODBC.DBExecManyTS(maobjTransTS, False, False)

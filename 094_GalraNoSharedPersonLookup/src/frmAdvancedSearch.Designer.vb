@@ -88,7 +88,7 @@ Partial Class frmAdvancedSearch
         Me.lblLabel = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
         Me.linHelpNote = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
         Me.pnlHelpNote = New Microsoft.VisualBasic.Compatibility.VB6.PanelArray(Me.components)
-        Me.ctlHelp = New GalraNo.Epm.Components.UI.NGEPMHelp()
+        Me.ctlHelp = New GalraNo.Epm.Components.UI.TALBETRAHelp()
         CType(Me.lstPayer, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.scrollSearch.SuspendLayout()
         CType(Me.cmdPayer, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -408,6 +408,6 @@ Partial Class frmAdvancedSearch
         Me.ResumeLayout(False)
 
     End Sub
-	Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.NGEPMHelp
+	Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.TALBETRAHelp
 #End Region 
 End Class

@@ -794,8 +794,8 @@ ErrorHandler:
         End If
 
         With ctlHelp
-            .Mode = GalraNo.Epm.Components.UI.NGEPMHelp.HelpMode.InitForm
-            .Mode = GalraNo.Epm.Components.UI.NGEPMHelp.HelpMode.AddTitle
+            .Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.HelpMode.InitForm
+            .Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.HelpMode.AddTitle
             .TitleText = "Advanced Search Criteria Notes:"
             .HelpText = "When using multiple search fields on this form, each value must be true to find results."
             .Go()

@@ -156,8 +156,8 @@ Partial Friend Class frmChartDtl
                     "mrkt_comments, person_id,  " & _
                     "referring_prov_id"
                     .Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and person_id = '" & Replace(msPersonID, "'", "''") & "'"
-                    .FormatCol(10) = TransTypeFormat.TypeDATETIME
-                    .FormatCol(11) = TransTypeFormat.TypeDATETIME
+                    .FormatCol(10) = TransTypeFormat.MMFormatDateTime
+                    .FormatCol(11) = TransTypeFormat.MMFormatDateTime
                     ' CodeListFile indexes follow the value slot numbers: 6 is cboRendering and 12
                     ' is cboNotice.
                     .CodeListFile(6) = "mf_provider_mstr,description,provider_id"
@@ -295,7 +295,7 @@ Partial Friend Class frmChartDtl
                     .AddParmVar("pi_city")
                     .AddParmVar("pi_state")
                     .AddParmVar("pi_zip")
-                    .AddParmVar("pi_modify_timestamp_tz", iTZRefId, TransTypeFormat.TypeNUMBER)
+                    .AddParmVar("pi_modify_timestamp_tz", iTZRefId, TransTypeFormat.mmFormatInt)
                     .AddParmVar("pi_country_id", "~")
                     .AddParmVar("pi_county_id", "~")
                     .AddParmVar("pi_country", "~")
@@ -371,8 +371,8 @@ Partial Friend Class frmChartDtl
                     .AddParmVar("pi_guar_id", "~")
                     .AddParmVar("pi_guar_type", "~")
                     .AddParmVar("pi_contact_person_id", "~")
-                    .AddParmVar("pi_user_id", gcMisc.User, TransTypeFormat.TypeSTRING)
-                    .AddParmVar("pi_update_patient_only_ind", "Y", TransTypeFormat.TypeSTRING)
+                    .AddParmVar("pi_user_id", gcMisc.User, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_update_patient_only_ind", "Y", TransTypeFormat.mmFormatText)
                     .AddParmVar("pi_last_letter_date", "~")
                     .AddParmObject("pi_user_defined1", txtUD(1))
                     .AddParmObject("pi_user_defined2", txtUD(2))
@@ -382,20 +382,20 @@ Partial Friend Class frmChartDtl
                     .AddParmObject("pi_print_stmt_ind", chkPrintStmt)
 
 
-                    .AddParmObject("pi_rendering_prov_id", cboRendering, TransTypeFormat.TypeSTRING)
+                    .AddParmObject("pi_rendering_prov_id", cboRendering, TransTypeFormat.mmFormatText)
 
                     .AddParmObject("pi_co_managed_ind", chkCoManage)
 
                     .AddParmObject("pi_privacy_notice_notes", txtNoticeNotes)
 
-                    .AddParmObject("pi_privacy_notice_issued", txtNoticeSent, TransTypeFormat.TypeDATETIME)
-                    .AddParmObject("pi_privacy_notice_received", txtNoticeReceived, TransTypeFormat.TypeDATETIME)
+                    .AddParmObject("pi_privacy_notice_issued", txtNoticeSent, TransTypeFormat.MMFormatDateTime)
+                    .AddParmObject("pi_privacy_notice_received", txtNoticeReceived, TransTypeFormat.MMFormatDateTime)
 
-                    .AddParmObject("pi_privacy_notice_code_id", cboNotice, TransTypeFormat.TypeSTRING)
-                    .AddParmVar("pi_co_managed_prov_id", msCoPhysID, TransTypeFormat.TypeSTRING)
+                    .AddParmObject("pi_privacy_notice_code_id", cboNotice, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_co_managed_prov_id", msCoPhysID, TransTypeFormat.mmFormatText)
                     ' Plan type 255 (set at 182) sends a null plan id, a null source id at 368 and
                     ' "NULL" as the source type at 372.
-                    .AddParmVar("pi_mrkt_plan_id", IIf(myPlanType = 255, vbNullString, msPlanID), TransTypeFormat.TypeSTRING)
+                    .AddParmVar("pi_mrkt_plan_id", IIf(myPlanType = 255, vbNullString, msPlanID), TransTypeFormat.mmFormatText)
 
                     .AddParmObject("pi_mrkt_details", txtMarketDetails)
 
@@ -406,18 +406,18 @@ Partial Friend Class frmChartDtl
                         .AddParmVar("pi_mrkt_source_id", "~")
                     Else
                         .AddParmVar("pi_mrkt_comments", "~")
-                        .AddParmVar("pi_mrkt_source_id", IIf(myPlanType = 255, vbNullString, msPlanSourceID), TransTypeFormat.TypeSTRING)
+                        .AddParmVar("pi_mrkt_source_id", IIf(myPlanType = 255, vbNullString, msPlanSourceID), TransTypeFormat.mmFormatText)
                     End If
 
 
-                    .AddParmVar("pi_mrkt_source_type", IIf(myPlanType = 255, "NULL", myPlanType), TransTypeFormat.TypeNUMBER)
+                    .AddParmVar("pi_mrkt_source_type", IIf(myPlanType = 255, "NULL", myPlanType), TransTypeFormat.mmFormatInt)
 
                     ' The referring id is sent only while the name box has text, so clearing the
                     ' name clears the id even if msReferringID still holds an old value.
                     If txtReferring.Text <> vbNullString Then
-                        .AddParmVar("pi_referring_prov_id", msReferringID, TransTypeFormat.TypeSTRING)
+                        .AddParmVar("pi_referring_prov_id", msReferringID, TransTypeFormat.mmFormatText)
                     Else
-                        .AddParmVar("pi_referring_prov_id", vbNullString, TransTypeFormat.TypeSTRING)
+                        .AddParmVar("pi_referring_prov_id", vbNullString, TransTypeFormat.mmFormatText)
                     End If
 
                     ' mbPrintStmtInd holds the box state from SELECT, so the date is stamped only

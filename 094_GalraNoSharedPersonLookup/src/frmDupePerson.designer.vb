@@ -48,7 +48,7 @@ Partial Class frmDupePerson
         Me.lblHelpText = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
         Me.lblLabel = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
         Me.linHelpNote = New Microsoft.VisualBasic.Compatibility.VB6.LabelArray(Me.components)
-        Me.ctlHelp = New Epm.Components.UI.NGEPMHelp()
+        Me.ctlHelp = New Epm.Components.UI.TALBETRAHelp()
         Me.cmdOverride = New System.Windows.Forms.Button()
         Me.cmdCancel = New System.Windows.Forms.Button()
         Me.fraRecords.SuspendLayout()
@@ -226,7 +226,7 @@ Partial Class frmDupePerson
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.TALBETRAHelp
     Public WithEvents cmdOverride As Button
     Public WithEvents cmdCancel As Button
 End Class

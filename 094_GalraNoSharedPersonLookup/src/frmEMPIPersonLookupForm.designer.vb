@@ -25,7 +25,7 @@ Partial Class frmEMPIPersonLookupForm
     Public WithEvents cmdIgnore As System.Windows.Forms.Button
     Public WithEvents cmdNoMatch As System.Windows.Forms.Button
     Public WithEvents cmdCancel As System.Windows.Forms.Button
-    Friend WithEvents ctlHelpResolve As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlHelpResolve As GalraNo.Epm.Components.UI.TALBETRAHelp
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
@@ -39,7 +39,7 @@ Partial Class frmEMPIPersonLookupForm
         Me.cmdIgnore = New System.Windows.Forms.Button()
         Me.cmdNoMatch = New System.Windows.Forms.Button()
         Me.cmdCancel = New System.Windows.Forms.Button()
-        Me.ctlHelpResolve = New GalraNo.Epm.Components.UI.NGEPMHelp()
+        Me.ctlHelpResolve = New GalraNo.Epm.Components.UI.TALBETRAHelp()
         Me.fraSearchResults.SuspendLayout()
         CType(Me.lstListing, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.imgLookup, System.ComponentModel.ISupportInitialize).BeginInit()

@@ -219,7 +219,7 @@ Partial Class frmEmployerLookup
 		Me.lstListing.IgnoreSearchEvents = False
 		Me.lstListing.Location = New System.Drawing.Point(36, 17)
 		Me.lstListing.Name = "lstListing"
-		Me.lstListing.RowColTextStyle = Epm.Components.ListBox.AlignConstants.ALeft
+		Me.lstListing.RowColTextStyle = Epm.Components.ListBox.AlignConstants.Left
 		Me.lstListing.Size = New System.Drawing.Size(509, 232)
 		Me.lstListing.TabIndex = 1
 		'

@@ -184,7 +184,7 @@ Friend Class frmEmployerLookup
 				meSearchStatus = LookupSearchStatus.lssSelected
 			End With
 
-		ElseIf meMode = EmployerLookupSearchMode.mfChartGuarantor Then
+		ElseIf meMode = EmployerLookupSearchMode.ngEmployerLookupSearchChartGuar Then
 			With eleMod
 				'Set the persons ID.
 				.PersonID = msPersonID
@@ -202,7 +202,7 @@ Friend Class frmEmployerLookup
 				'Get the new person's ID.
 				msEmployerID = .EmployerID
 			End With
-		ElseIf meMode = EmployerLookupSearchMode.mfEncounterGuarantor Then
+		ElseIf meMode = EmployerLookupSearchMode.ngEmployerLookupSearchEncGuar Then
 			With eleMod
 				'Set the persons ID.
 				.PersonID = msPersonID
@@ -221,7 +221,7 @@ Friend Class frmEmployerLookup
 				msEmployerID = .EmployerID
 			End With
 
-		ElseIf meMode = EmployerLookupSearchMode.mfInsGroupEmpSearch Then
+		ElseIf meMode = EmployerLookupSearchMode.ngEmployerLookupSearchInsEmp Then
 			With eleMod
 				'Set the persons ID.
 				.PersonID = vbNullString
@@ -292,7 +292,7 @@ Friend Class frmEmployerLookup
 				Else
                gcMisc.ShowMessageBox("This employer is already attached to this person.  Please select another.", MsgBoxStyle.Exclamation, "")
 				End If
-			ElseIf meMode = EmployerLookupSearchMode.mfChartGuarantor Then
+			ElseIf meMode = EmployerLookupSearchMode.ngEmployerLookupSearchChartGuar Then
 				With eleMod
 					'Set the person's ID.
 					.PersonID = msPersonID
@@ -306,7 +306,7 @@ Friend Class frmEmployerLookup
 					miEmployerStatus = .Status
 				End With
 
-			ElseIf meMode = EmployerLookupSearchMode.mfEncounterGuarantor Then
+			ElseIf meMode = EmployerLookupSearchMode.ngEmployerLookupSearchEncGuar Then
 				With eleMod
 					'Set the person's ID.
 					.PersonID = msPersonID
@@ -327,7 +327,7 @@ Friend Class frmEmployerLookup
 
          ' With no person, insurance group searches open the employer in insurance mode. All other
          ' modes open it for update.
-         If meMode = EmployerLookupSearchMode.mfInsGroupEmpSearch Then
+         If meMode = EmployerLookupSearchMode.ngEmployerLookupSearchInsEmp Then
             With eleMod
                'Set the employer ID.
                .PersonID = vbNullString
@@ -494,8 +494,8 @@ Friend Class frmEmployerLookup
       ' Purpose: Format form elements according to record lookup mode.
 
       Select Case eMode
-         Case EmployerLookupSearchMode.mfChartGuarantor,
-              EmployerLookupSearchMode.mfEncounterGuarantor
+         Case EmployerLookupSearchMode.ngEmployerLookupSearchChartGuar,
+              EmployerLookupSearchMode.ngEmployerLookupSearchEncGuar
 
             With Me
                .Text = "Guarantor Search"

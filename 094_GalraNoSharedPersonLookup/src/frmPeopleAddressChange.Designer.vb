@@ -28,7 +28,7 @@
         Me.picConvert = New System.Windows.Forms.PictureBox
         Me.cmdCancel = New System.Windows.Forms.Button
         Me.cmdOK = New System.Windows.Forms.Button
-        Me.ctlHelp = New GalraNo.Epm.Components.UI.NGEPMHelp
+        Me.ctlHelp = New GalraNo.Epm.Components.UI.TALBETRAHelp
         CType(Me.lstPeopAddr, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.picConvert, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -92,7 +92,7 @@
         '
         Me.ctlHelp.HelpText = ""
         Me.ctlHelp.Location = New System.Drawing.Point(8, 171)
-        Me.ctlHelp.Mode = GalraNo.Epm.Components.UI.NGEPMHelp.HelpModes.ListBoxHelp
+        Me.ctlHelp.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.HelpModes.ListBoxHelp
         Me.ctlHelp.Name = "ctlHelp"
         Me.ctlHelp.Size = New System.Drawing.Size(335, 80)
         Me.ctlHelp.TabIndex = 11
@@ -126,6 +126,6 @@
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.TALBETRAHelp
 #End Region
 End Class

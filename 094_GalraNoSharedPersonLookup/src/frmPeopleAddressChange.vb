@@ -321,10 +321,10 @@ Friend Class frmPeopleAddressChange
 
             ' These indexes refer to result columns and match the list column constants; see
             ' LoadListBox.
-            .FormatCol(mmPeopAddrColName) = Odbc.TransTypeFormat.tpLastNameFirstName
+            .FormatCol(mmPeopAddrColName) = Odbc.TransTypeFormat.mmFormatLastFirstName
             .CodeListFile(mmPeopAddrColRelation) = "ct_relation"
             .FormatCol(mmPeopAddrColFullAddress) = Odbc.TransTypeFormat.tpGetAddressString
-            .FormatCol(mmPeopAddrColHomePhone) = Odbc.TransTypeFormat.tpPhone
+            .FormatCol(mmPeopAddrColHomePhone) = Odbc.TransTypeFormat.mmFormatPhone
 
         End With
 
@@ -500,10 +500,10 @@ ErrHandler:
                         .AddParmVar("pi_language_id", "~", Odbc.TransTypeFormat.tpLiteral)
                         .AddParmVar("pi_religion_id", "~", Odbc.TransTypeFormat.tpLiteral)
                         .AddParmVar("pi_church_id", "~", Odbc.TransTypeFormat.tpLiteral)
-                        .AddParmVar("pi_user_id", gcMisc.User, Odbc.TransTypeFormat.tpNumber)
+                        .AddParmVar("pi_user_id", gcMisc.User, Odbc.TransTypeFormat.mmFormatInt)
                         ' 0 unless time zones are enabled, in which case it is the reference ID of
                         ' the current server date.
-                        .AddParmVar("pi_modify_timestamp_tz", lngModifyTimestampRefID, Odbc.TransTypeFormat.tpNumber)
+                        .AddParmVar("pi_modify_timestamp_tz", lngModifyTimestampRefID, Odbc.TransTypeFormat.mmFormatInt)
                         .AddParmVar("pi_primarycare_prov_id", "~", Odbc.TransTypeFormat.tpLiteral)
                         .AddParmVar("pi_primarycare_prov_name", "~", Odbc.TransTypeFormat.tpLiteral)
                         .AddParmVar("pi_primary_dental_prov_id", "~", Odbc.TransTypeFormat.tpLiteral)
@@ -603,7 +603,7 @@ ErrHandler:
             GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(ImageIcon, "FEETICKET")
 
             'Setup picConvert
-            If geSource <> Misc.SourceApplication.NextMD Then
+            If geSource <> Misc.SourceApplication.ngSourceNextMD Then
                 ' ConvertImage is set only when the source is not NextMD. FormClosed clears it
                 ' again.
                 .ConvertImage = picConvert
@@ -614,7 +614,7 @@ ErrHandler:
         Icon = Icon.FromHandle(CType(ImageIcon, Bitmap).GetHicon())
 
         With ctlHelp
-            .Mode = GalraNo.Epm.Components.UI.NGEPMHelp.HelpModes.Warning
+            .Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.HelpModes.Warning
             .HelpText = "One or more relationships were found that have different addresses or home phones. " _
                  & "Clicking [ OK ] will update all selected relationships in the list with the updated address and home phone."
             .Go()

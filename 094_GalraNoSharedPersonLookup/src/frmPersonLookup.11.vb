@@ -235,7 +235,7 @@ Partial Class frmPersonLookup
         ' currently show.
         If modPersonLookup.geSource = Epm.Components.Misc.SourceApplication.ngSourceNextMD Then
             mclstListing.ColumnPicture(35) = pSortDesc
-            mclstListing.SortDependents(-1, 35, Epm.Components.ListBox.ListBoxSort.ngSortDescending, False, "")
+            mclstListing.SortDependents(-1, 35, Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
             miSortCol = 35
         Else
             Dim iCol As Short
@@ -246,21 +246,21 @@ Partial Class frmPersonLookup
                     ' decides the sort.
                     If .ColumnPicture(iCol) IsNot Nothing AndAlso .ColumnPicture(iCol).Equals(pSortAsc) Then
                         If iCol <> 10 And iCol <> 14 Then
-                            .SortDependents(-1, iCol, Epm.Components.ListBox.ListBoxSort.ngSortAscending, False, "")
+                            .SortDependents(-1, iCol, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                         ElseIf iCol = 10 Then
-                            .SortDependents(-1, 11, Epm.Components.ListBox.ListBoxSort.ngSortAscending, False, "")
+                            .SortDependents(-1, 11, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                         ElseIf iCol = 14 Then
-                            .SortDependents(-1, 15, Epm.Components.ListBox.ListBoxSort.ngSortAscending, False, "")
+                            .SortDependents(-1, 15, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                         End If
                         Exit Sub
                     End If
                     If .ColumnPicture(iCol) IsNot Nothing AndAlso .ColumnPicture(iCol).Equals(pSortDesc) Then
                         If iCol <> 10 And iCol <> 14 Then
-                            .SortDependents(-1, iCol, Epm.Components.ListBox.ListBoxSort.ngSortDescending, False, "")
+                            .SortDependents(-1, iCol, Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
                         ElseIf iCol = 10 Then
-                            .SortDependents(-1, 11, Epm.Components.ListBox.ListBoxSort.ngSortDescending, False, "")
+                            .SortDependents(-1, 11, Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
                         ElseIf iCol = 14 Then
-                            .SortDependents(-1, 15, Epm.Components.ListBox.ListBoxSort.ngSortDescending, False, "")
+                            .SortDependents(-1, 15, Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
                         End If
                         Exit Sub
                     End If
@@ -268,7 +268,7 @@ Partial Class frmPersonLookup
                 ' Reached only when no header from column 4 onward shows a sort picture; ascending
                 ' on column 4 becomes the default.
                 .ColumnPicture(4) = pSortAsc
-                .SortDependents(-1, 4, Epm.Components.ListBox.ListBoxSort.ngSortAscending, False, "")
+                .SortDependents(-1, 4, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                 miSortCol = 4
             End With
         End If
@@ -311,7 +311,7 @@ Partial Class frmPersonLookup
                 cmdNew.Left = CInt(VB6.TwipsToPixelsX(VB6.PixelsToTwipsX(cmdOpen.Left) - VB6.PixelsToTwipsX(cmdNew.Width) - 90))
                 ' This only ever enables New, never disables it, so it stays as it was when add
                 ' access is missing or the MPI is external.
-                If modPersonLookup.gcSecurity.CheckModuleAddAccess(Epm.Components.Security.PermPosModule.ngModPatient) And Not (modPersonLookup.gcEMPI.MPIMode = GalraNo.[Shared].ExternalMpi.NGCEMPI.ngMPIMode.ngMPIExternal) Then
+                If modPersonLookup.gcSecurity.CheckModuleAddAccess(Epm.Components.Security.PermPosModule.ngModPatient) And Not (modPersonLookup.gcEMPI.MPIMode = GalraNo.[Shared].ExternalMpi.NGCEMPI.ngMPIMode.ngMPIModeExternal) Then
                     cmdNew.Enabled = True
                 End If
                 lstListing.TabStop = True
@@ -347,7 +347,7 @@ Partial Class frmPersonLookup
         cmdOK.Left = CInt(VB6.TwipsToPixelsX(VB6.PixelsToTwipsX(cmdClose.Left) - 90 - VB6.PixelsToTwipsX(cmdClose.Width)))
         cmdOK.Visible = False
 
-        If modPersonLookup.gcEMPI.MPIMode = GalraNo.[Shared].ExternalMpi.NGCEMPI.ngMPIMode.ngMPIExternal Then
+        If modPersonLookup.gcEMPI.MPIMode = GalraNo.[Shared].ExternalMpi.NGCEMPI.ngMPIMode.ngMPIModeExternal Then
             ' 1500 twips is 100 pixels at 96 DPI.
             Me.Top = CInt(VB6.TwipsToPixelsY(1500))
         End If

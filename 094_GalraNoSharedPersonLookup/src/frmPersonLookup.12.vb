@@ -169,31 +169,31 @@ Partial Friend Class frmPersonLookup
             .ColumnStyle(38) = 256
             .ColumnStyle(5) = 32768
 
-            .ColumnTextStyle(4) = HeaderStyles.Centered
+            .ColumnTextStyle(4) = HeaderStyles.Center
 
-            .ColumnTextStyle(7) = HeaderStyles.Centered
+            .ColumnTextStyle(7) = HeaderStyles.Center
 
-            .ColumnTextStyle(8) = HeaderStyles.Centered
-            .ColumnTextStyle(9) = HeaderStyles.Centered
-            .ColumnTextStyle(10) = HeaderStyles.Centered
-            .ColumnTextStyle(14) = HeaderStyles.Centered
-            .ColumnTextStyle(12) = HeaderStyles.Centered
-            .ColumnTextStyle(17) = HeaderStyles.Centered
-            .ColumnTextStyle(18) = HeaderStyles.Centered
-            .ColumnTextStyle(19) = HeaderStyles.Centered
+            .ColumnTextStyle(8) = HeaderStyles.Center
+            .ColumnTextStyle(9) = HeaderStyles.Center
+            .ColumnTextStyle(10) = HeaderStyles.Center
+            .ColumnTextStyle(14) = HeaderStyles.Center
+            .ColumnTextStyle(12) = HeaderStyles.Center
+            .ColumnTextStyle(17) = HeaderStyles.Center
+            .ColumnTextStyle(18) = HeaderStyles.Center
+            .ColumnTextStyle(19) = HeaderStyles.Center
             .ColumnStyle(19) = 3
-            .ColumnTextStyle(42) = HeaderStyles.Centered
+            .ColumnTextStyle(42) = HeaderStyles.Center
 
             .ColumnStyle(22) = 3
-            .ColumnTextStyle(22) = HeaderStyles.Centered
+            .ColumnTextStyle(22) = HeaderStyles.Center
 
             .ColumnStyle(23) = 3
-            .ColumnTextStyle(23) = HeaderStyles.Centered
+            .ColumnTextStyle(23) = HeaderStyles.Center
 
             .ColumnStyle(24) = 3
-            .ColumnTextStyle(24) = HeaderStyles.Centered
+            .ColumnTextStyle(24) = HeaderStyles.Center
 
-            .ColumnTextStyle(39) = HeaderStyles.Centered
+            .ColumnTextStyle(39) = HeaderStyles.Center
 
             ' Document columns 25–27, 32 and 34 are 40 wide only for source 6, the same source
             ' that makes the form 5600 twips taller in CenterForm. For other sources they keep
@@ -201,23 +201,23 @@ Partial Friend Class frmPersonLookup
             If geSource = CType(6, SourceApplication) Then
                 .ColumnWidth(25) = 40 'Category
                 .ColumnText(25) = "Category"
-                .ColumnTextStyle(25) = HeaderStyles.Centered
+                .ColumnTextStyle(25) = HeaderStyles.Center
 
                 .ColumnWidth(26) = 40 'Doc Type
                 .ColumnText(26) = "Doc Type"
-                .ColumnTextStyle(26) = HeaderStyles.Centered
+                .ColumnTextStyle(26) = HeaderStyles.Center
 
                 .ColumnWidth(27) = 40 'Index Value
                 .ColumnText(27) = "Index Value"
-                .ColumnTextStyle(27) = HeaderStyles.Centered
+                .ColumnTextStyle(27) = HeaderStyles.Center
 
                 .ColumnWidth(32) = 40 'DocFieldId
                 .ColumnText(32) = "Doc Field"
-                .ColumnTextStyle(32) = HeaderStyles.Centered
+                .ColumnTextStyle(32) = HeaderStyles.Center
 
                 .ColumnWidth(34) = 40 'DocumentId
                 .ColumnText(34) = "Doc #"
-                .ColumnTextStyle(34) = HeaderStyles.Centered
+                .ColumnTextStyle(34) = HeaderStyles.Center
 
                 .ColumnWidth(35) = 0
                 .ColumnStyle(35) = 256
@@ -225,27 +225,27 @@ Partial Friend Class frmPersonLookup
             Else
                 .ColumnWidth(25) = 0 'Category
                 .ColumnText(25) = "Category"
-                .ColumnTextStyle(25) = HeaderStyles.Centered
+                .ColumnTextStyle(25) = HeaderStyles.Center
                 .ColumnStyle(25) = 256
 
                 .ColumnWidth(26) = 0 'Doc Type
                 .ColumnText(26) = "Doc Type"
-                .ColumnTextStyle(26) = HeaderStyles.Centered
+                .ColumnTextStyle(26) = HeaderStyles.Center
                 .ColumnStyle(26) = 256
 
                 .ColumnWidth(27) = 0 'Index Value
                 .ColumnText(27) = "Index Value"
-                .ColumnTextStyle(27) = HeaderStyles.Centered
+                .ColumnTextStyle(27) = HeaderStyles.Center
                 .ColumnStyle(27) = 256
 
                 .ColumnWidth(32) = 0 'DocFieldId
                 .ColumnText(32) = "Doc Field"
-                .ColumnTextStyle(32) = HeaderStyles.Centered
+                .ColumnTextStyle(32) = HeaderStyles.Center
                 .ColumnStyle(32) = 256
 
                 .ColumnWidth(34) = 0 'DocumentId
                 .ColumnText(34) = "Doc #"
-                .ColumnTextStyle(34) = HeaderStyles.Centered
+                .ColumnTextStyle(34) = HeaderStyles.Center
 
                 .ColumnWidth(35) = 0
                 .ColumnStyle(35) = 256
@@ -255,27 +255,27 @@ Partial Friend Class frmPersonLookup
             ' pair with the visible columns 32, 25, 26, 27 and 34 in that order.
             .ColumnWidth(29) = 0  'Category
             .ColumnText(29) = "CategoryID"
-            .ColumnTextStyle(29) = HeaderStyles.Centered
+            .ColumnTextStyle(29) = HeaderStyles.Center
             .ColumnStyle(29) = 256
 
             .ColumnWidth(30) = 0  'Doc Type
             .ColumnText(30) = "DocTypeID"
-            .ColumnTextStyle(30) = HeaderStyles.Centered
+            .ColumnTextStyle(30) = HeaderStyles.Center
             .ColumnStyle(30) = 256
 
             .ColumnWidth(31) = 0  'Index Value
             .ColumnText(31) = "IndexID"
-            .ColumnTextStyle(31) = HeaderStyles.Centered
+            .ColumnTextStyle(31) = HeaderStyles.Center
             .ColumnStyle(31) = 256
 
             .ColumnWidth(28) = 0  'DocFieldId
             .ColumnText(28) = "DocFieldId"
-            .ColumnTextStyle(28) = HeaderStyles.Centered
+            .ColumnTextStyle(28) = HeaderStyles.Center
             .ColumnStyle(28) = 256
 
             .ColumnWidth(33) = 0  'DocumentID
             .ColumnText(33) = "DocumentID"
-            .ColumnTextStyle(33) = HeaderStyles.Centered
+            .ColumnTextStyle(33) = HeaderStyles.Center
             .ColumnStyle(33) = 256
 
             .ColumnWidth(43) = 0

@@ -90,7 +90,7 @@ Partial Friend Class frmPersonLookup
                 cmdArrow.Visible = (Not mbHideArrow) And ((geSource = GalraNo.Epm.Components.Misc.SourceApplication.lngSourceWhoWhen) Or (geSource = GalraNo.Epm.Components.Misc.SourceApplication.lngSourceScheduler))
                 ' In patient mode, New is disabled under a valid external MPI setup whatever
                 ' PatSynchInd is. The other modes also require PatSynchInd <> "Y".
-                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngExternal And gcEMPI.ValidExternalSetup = True Then
+                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.ValidExternalSetup = True Then
                     cmdNew.Enabled = False
                 End If
                 If geSource = GalraNo.Epm.Components.Misc.SourceApplication.lngSourceComplete Then 'Enable and display enroll status since most likely we are doing an enrollment.
@@ -161,7 +161,7 @@ Partial Friend Class frmPersonLookup
                 If mbAdd2Incl Then cmdAccept.Visible = True
                 cmdArrow.Visible = (Not mbHideArrow) And ((geSource = GalraNo.Epm.Components.Misc.SourceApplication.lngSourceWhoWhen) Or (geSource = GalraNo.Epm.Components.Misc.SourceApplication.lngSourceScheduler))
                 ' Of the three modes in this case, only ngSearchPersons disables New.
-                If meSearchMode = SearchMode.ngSearchPersons And gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngExternal And gcEMPI.PatSynchInd <> "Y" And gcEMPI.ValidExternalSetup = True Then
+                If meSearchMode = SearchMode.ngSearchPersons And gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.PatSynchInd <> "Y" And gcEMPI.ValidExternalSetup = True Then
                     cmdNew.Enabled = False
                 End If
                 HelpFile = Global.GalraNo.Epm.Components.Misc.HelpFileEnum.PT_HELP 'PTHELP
@@ -177,7 +177,7 @@ Partial Friend Class frmPersonLookup
                 chkRelations.CheckState = CheckState.Unchecked : chkRelations.Visible = False : cmdSelf.Visible = False
                 If mbAdd2Incl Then cmdAccept.Visible = True
                 ' New is disabled here only for appointment scheduling.
-                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngExternal And gcEMPI.PatSynchInd <> "Y" And meSearchMode = SearchMode.ngSearchApptSched And gcEMPI.ValidExternalSetup = True Then
+                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.PatSynchInd <> "Y" And meSearchMode = SearchMode.ngSearchApptSched And gcEMPI.ValidExternalSetup = True Then
                     cmdNew.Enabled = False
                 End If
                 If meSearchMode = SearchMode.ngSearchApptSched Then
@@ -213,7 +213,7 @@ Partial Friend Class frmPersonLookup
                     chkPhoneticSearch.Visible = False
                 End If
                 If mbAdd2Incl Then cmdAccept.Visible = True
-                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngExternal And gcEMPI.PatSynchInd <> "Y" And gcEMPI.ValidExternalSetup = True Then
+                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.PatSynchInd <> "Y" And gcEMPI.ValidExternalSetup = True Then
                     cmdNew.Enabled = False
                 End If
             Case SearchMode.ngSearchContact
@@ -242,7 +242,7 @@ Partial Friend Class frmPersonLookup
                     chkPhoneticSearch.Visible = False
                 End If
                 If mbAdd2Incl Then cmdAccept.Visible = True
-                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngExternal And gcEMPI.PatSynchInd <> "Y" And gcEMPI.ValidExternalSetup = True Then
+                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.PatSynchInd <> "Y" And gcEMPI.ValidExternalSetup = True Then
                     cmdNew.Enabled = False
                 End If
             ' Guarantor-type lookups are the only ones that show Self. The final Else caption
@@ -278,7 +278,7 @@ Partial Friend Class frmPersonLookup
                 lblLabel(27).Left = txtHomePhone.Left
                 txtPolicyNbr.Left = lblLabel(27).Left
                 If mbAdd2Incl Then cmdAccept.Visible = True
-                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngExternal And gcEMPI.PatSynchInd <> "Y" And gcEMPI.ValidExternalSetup = True Then
+                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.PatSynchInd <> "Y" And gcEMPI.ValidExternalSetup = True Then
                     cmdNew.Enabled = False
                 End If
             ' fraEMPI stays hidden but is placed 390 twips below cboViewBy, and fraSearch is sized
@@ -483,7 +483,7 @@ Partial Friend Class frmPersonLookup
         End If
         ' Under external MPI, the external MPI search mode leaves chkExpired untouched. Every
         ' other case takes its default from the practice preference.
-        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngExternal Then
+        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal Then
             If meSearchMode <> SearchMode.ngSearchExternalMPI Then
                 If gcODBC.GetPracticePref(Global.GalraNo.Epm.Components.App.PreferenceKeyID.EXTERNAL_MPI_SHOW_EXPIRED_PERSONS_PREF, False) Then
                     chkExpired.CheckState = CheckState.Checked
@@ -506,7 +506,7 @@ Partial Friend Class frmPersonLookup
         If gcSecurity.CheckModuleAddAccess(Global.GalraNo.Epm.Components.Security.PermPosModule.mpmSearchResultsEmergrent) Then
             ' The empty branch keeps New disabled. This test reads cmdNew.Enabled as the mode
             ' branches left it, so it must stay after the Select Case.
-            If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngExternal And gcEMPI.ValidExternalSetup = True And cmdNew.Enabled = False Then 'external mpi
+            If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.ValidExternalSetup = True And cmdNew.Enabled = False Then 'external mpi
             Else
                 cmdNew.Enabled = True
                 cmdNew.Visible = True

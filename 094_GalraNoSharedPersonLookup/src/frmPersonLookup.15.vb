@@ -85,7 +85,7 @@ Partial Friend Class frmPersonLookup
     End If
 
     '------------------------ICS Amendments Pane
-    If geSource = SourceApplication.ICS Then
+    If geSource = SourceApplication.ngSourceICS Then
       If fraICS.Visible Then
         txtIcsSearch.Text = vbNullString
         ' The advanced filter and its having count are reset together.
@@ -260,7 +260,7 @@ Error_Renamed:
 
     If mbLoading Then Exit Sub
 
-    gcEventsSettings.UseObject(cboEnrollStatus, EventSettings.EventAction.Click)
+    gcEventsSettings.UseObject(cboEnrollStatus, EventSettings.EventAction.ngEAClickCombo)
   End Sub
   ''' <summary>
   ''' Close-up and Leave both route here, so one selection can be logged more than once.
@@ -273,7 +273,7 @@ Error_Renamed:
   ''' </summary>
   Private Sub cboEnrollStatus_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboEnrollStatus.KeyDown
     If e.KeyCode = Keys.Down Then
-      gcEventsSettings.UseObject(cboEnrollStatus, EventSettings.EventAction.KeyDown)
+      gcEventsSettings.UseObject(cboEnrollStatus, EventSettings.EventAction.ngEADownArrowCombo)
     End If
   End Sub
   Private Sub cboEnrollStatus_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboEnrollStatus.Leave
@@ -284,20 +284,20 @@ Error_Renamed:
 
     If mbLoading Then Exit Sub
 
-    gcEventsSettings.UseObject(cboExtType, EventSettings.EventAction.Click)
+    gcEventsSettings.UseObject(cboExtType, EventSettings.EventAction.ngEAClickCombo)
   End Sub
   Private Sub cboExtType_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboExtType.CloseUp
     cboExtType_ClickEvent(cboExtType, New System.EventArgs())
   End Sub
   Private Sub cboExtType_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboExtType.KeyDown
     If e.KeyCode = Keys.Down Then
-      gcEventsSettings.UseObject(cboExtType, EventSettings.EventAction.KeyDown)
+      gcEventsSettings.UseObject(cboExtType, EventSettings.EventAction.ngEADownArrowCombo)
     End If
   End Sub
   Private Sub cboJobType_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboJobType.ClickEvent
     If mbLoading Then Exit Sub
 
-    gcEventsSettings.UseObject(cboJobType, EventSettings.EventAction.Click)
+    gcEventsSettings.UseObject(cboJobType, EventSettings.EventAction.ngEAClickCombo)
   End Sub
 
   Private Sub cboJobType_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboJobType.CloseUp
@@ -305,14 +305,14 @@ Error_Renamed:
   End Sub
   Private Sub cboJobType_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboJobType.KeyDown
     If e.KeyCode = Keys.Down Then
-      gcEventsSettings.UseObject(cboJobType, EventSettings.EventAction.KeyDown)
+      gcEventsSettings.UseObject(cboJobType, EventSettings.EventAction.ngEADownArrowCombo)
     End If
   End Sub
   Private Sub cboLocation_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboLocation.ClickEvent
 
     If mbLoading Then Exit Sub
 
-    gcEventsSettings.UseObject(cboLocation, EventSettings.EventAction.Click)
+    gcEventsSettings.UseObject(cboLocation, EventSettings.EventAction.ngEAClickCombo)
 
 
     ' A location change also re-checks the search, unlike the enroll status, external type and job
@@ -326,7 +326,7 @@ Error_Renamed:
   End Sub
   Private Sub cboLocation_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboLocation.KeyDown
     If e.KeyCode = Keys.Down Then
-      gcEventsSettings.UseObject(cboLocation, EventSettings.EventAction.KeyDown)
+      gcEventsSettings.UseObject(cboLocation, EventSettings.EventAction.ngEADownArrowCombo)
     End If
 
   End Sub
@@ -337,7 +337,7 @@ Error_Renamed:
   Private Sub cboRendering_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboRendering.ClickEvent
     If mbLoading Then Exit Sub
 
-    gcEventsSettings.UseObject(cboRendering, EventSettings.EventAction.Click)
+    gcEventsSettings.UseObject(cboRendering, EventSettings.EventAction.ngEAClickCombo)
 
 
     ValidateSearch()
@@ -349,7 +349,7 @@ Error_Renamed:
   End Sub
   Private Sub cboRendering_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboRendering.KeyDown
     If e.KeyCode = Keys.Down Then
-      gcEventsSettings.UseObject(cboRendering, EventSettings.EventAction.KeyDown)
+      gcEventsSettings.UseObject(cboRendering, EventSettings.EventAction.ngEADownArrowCombo)
     End If
 
   End Sub
@@ -375,7 +375,7 @@ Error_Renamed:
 
     If mbLoading Then Exit Sub
 
-    gcEventsSettings.UseObject(cboSex, EventSettings.EventAction.Click)
+    gcEventsSettings.UseObject(cboSex, EventSettings.EventAction.ngEAClickCombo)
 
 
     ValidateSearch()
@@ -389,7 +389,7 @@ Error_Renamed:
   End Sub
   Private Sub cboSex_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboSex.KeyDown
     If e.KeyCode = Keys.Down Then
-      gcEventsSettings.UseObject(cboSex, EventSettings.EventAction.KeyDown)
+      gcEventsSettings.UseObject(cboSex, EventSettings.EventAction.ngEADownArrowCombo)
     End If
   End Sub
 

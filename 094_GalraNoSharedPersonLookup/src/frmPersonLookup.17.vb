@@ -14,7 +14,7 @@ Partial Friend Class frmPersonLookup
         ' Ignores clicks raised while the form is loading or clearing criteria.
         If mbLoading Then Exit Sub
 
-        gcEventsSettings.UseObject(cboSpecialty, GalraNo.Epm.Components.EventSettings.EventAction.ngActionComboClick, Nothing)
+        gcEventsSettings.UseObject(cboSpecialty, GalraNo.Epm.Components.EventSettings.EventAction.ngEAClickCombo, Nothing)
         ValidateSearch()
 
     End Sub
@@ -291,7 +291,7 @@ Partial Friend Class frmPersonLookup
 
         ' For EHR callers that are not ICS the selection is not recorded, so the search status
         ' stays unchanged.
-        If geSource = GalraNo.Epm.Components.Misc.SourceApplication.EHR AndAlso Not IsSourceApplicationICS Then
+        If geSource = GalraNo.Epm.Components.Misc.SourceApplication.ngSourceEHR AndAlso Not IsSourceApplicationICS Then
             Exit Sub
         End If
         If sPersonID <> CStr(Nothing) Then
@@ -299,7 +299,7 @@ Partial Friend Class frmPersonLookup
             meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngPatientSelected
             ' The enterprise chart indicator is looked up only when enterprise charting is on and
             ' the caller is not ICS.
-            If mbEntChartInd And geSource <> GalraNo.Epm.Components.Misc.SourceApplication.ICS Then
+            If mbEntChartInd And geSource <> GalraNo.Epm.Components.Misc.SourceApplication.ngSourceICS Then
                 msEntPatientInd = GetEntPatientInd(sPersonID)
             End If
 
@@ -367,7 +367,7 @@ Partial Friend Class frmPersonLookup
                 PositionViewByControls()
                 mbLoading = False
 
-                If geSource = GalraNo.Epm.Components.Misc.SourceApplication.ICS Then
+                If geSource = GalraNo.Epm.Components.Misc.SourceApplication.ngSourceICS Then
                     msDocTypeList = CStr(Nothing)
                 End If
                 If Me.Visible Then txtLast.Focus()
@@ -401,7 +401,7 @@ Partial Friend Class frmPersonLookup
 
         mbLoading = False
 
-        If geSource = GalraNo.Epm.Components.Misc.SourceApplication.ICS Then
+        If geSource = GalraNo.Epm.Components.Misc.SourceApplication.ngSourceICS Then
             msDocTypeList = CStr(Nothing)
         End If
 
@@ -430,7 +430,7 @@ Partial Friend Class frmPersonLookup
 
     Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
 
-        meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngCancelPressed
+        meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngLookupStatusCancelled
 
         Me.Close()
 
@@ -441,7 +441,7 @@ Partial Friend Class frmPersonLookup
         ' In silent mode an empty listing counts as cancel, and no item is selected, so the caller
         ' sees no patient.
         If gbCustomChartSilentMode And mclstListing.ListCount <= 0 Then
-            meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngCancelPressed
+            meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngLookupStatusCancelled
         Else
             meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngOKPressed
         End If

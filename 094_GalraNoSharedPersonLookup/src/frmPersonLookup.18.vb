@@ -91,7 +91,7 @@ Partial Friend Class frmPersonLookup
                 miPersonStatus = .Status
                 msPersonID = .PersonID
                 If miPersonStatus = 3014 Then
-                    meSearchStatus = Epm.Components.Misc.LookupSearchStatus.ngLookupCancel
+                    meSearchStatus = Epm.Components.Misc.LookupSearchStatus.ngLookupStatusCancelled
                 End If
             End With
         Else
@@ -222,7 +222,7 @@ Partial Friend Class frmPersonLookup
                 ' A cancel closes the lookup even where it would otherwise have been kept
                 ' open.
                 If miPersonStatus = 3014 Then
-                    meSearchStatus = Epm.Components.Misc.LookupSearchStatus.ngLookupCancel
+                    meSearchStatus = Epm.Components.Misc.LookupSearchStatus.ngLookupStatusCancelled
                     bKeepOpen = False
                 End If
             End With

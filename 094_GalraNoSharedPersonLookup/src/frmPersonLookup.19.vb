@@ -653,7 +653,7 @@ HandleErr:
     Private Sub txtHomePhone_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtHomePhone.Enter
         ' Focus changes are passed to gcEventsSettings, on entering here and on leaving in
         ' txtHomePhone_Leave.
-        gcEventsSettings.UseObject(txtHomePhone, EventSettings.EventAction.GotFocus)
+        gcEventsSettings.UseObject(txtHomePhone, EventSettings.EventAction.ngEAGotFocusPhone)
     End Sub
     Private Sub txtHomePhone_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtHomePhone.KeyPress
 
@@ -678,7 +678,7 @@ HandleErr:
 
     End Sub
     Private Sub txtHomePhone_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtHomePhone.Leave
-        gcEventsSettings.UseObject(txtHomePhone, EventSettings.EventAction.LostFocus)
+        gcEventsSettings.UseObject(txtHomePhone, EventSettings.EventAction.ngEALostFocusPhone)
     End Sub
     Private Sub txtL4DSSN_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         If mbLoading Then Exit Sub

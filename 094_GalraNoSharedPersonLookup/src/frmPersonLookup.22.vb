@@ -54,7 +54,7 @@ Partial Friend Class frmPersonLookup
         With gcEMPI
             ' Only the external MPI mode links to the external index; in every other mode this sub
             ' does nothing.
-            If .MPIMode = NGCEMPI.ngMPIMode.External Then
+            If .MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal Then
 
                 'Current networkid does not solicit an external patient identifier exit validation
                 If msPersonID = Nothing Then Exit Sub
@@ -137,7 +137,7 @@ Partial Friend Class frmPersonLookup
                             ' Overwrites the DOB set above with the database date format before
                             ' the add. Trusted link "P" adds and links without showing the match
                             ' dialog.
-                            .DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.ngdDate, True)
+                            .DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.mmFormatDate, True)
                             .SSN = gcPerson.SSN
                             msExternalID = .NGMiniAdd(gcPerson.FirstName, gcPerson.LastName, gcPerson.Sex, gcPerson.MiddleName, Nothing)
                             .CreatePatientLink(msPersonID, msExternalID)
@@ -151,7 +151,7 @@ Partial Friend Class frmPersonLookup
                                 ' No match: a minimal record is added externally and linked to
                                 ' this person.
                                 If .Status = EMPIReturnTypes.ngNoMatch Then
-                                    gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.ngdDate, True)
+                                    gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.mmFormatDate, True)
                                     gcEMPI.SSN = gcPerson.SSN
                                     msExternalID = gcEMPI.NGMiniAdd(gcPerson.FirstName, gcPerson.LastName, gcPerson.Sex, gcPerson.MiddleName, Nothing)
                                     gcEMPI.CreatePatientLink(msPersonID, msExternalID)
@@ -161,7 +161,7 @@ Partial Friend Class frmPersonLookup
                                     ' On a match, the external id is the one gcEMPI holds after
                                     ' the dialog.
                                     msExternalID = gcEMPI.ExternalID
-                                    gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.ngdDate, True)
+                                    gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.mmFormatDate, True)
                                     gcEMPI.SSN = gcPerson.SSN
                                     gcEMPI.CreatePatientLink(msPersonID, msExternalID)
                                     gcEMPI.ProcessOtherEnabledMPIs(msPersonID)
@@ -189,7 +189,7 @@ Partial Friend Class frmPersonLookup
                             gcEMPI.MiddleName = gcPerson.MiddleName
                             gcEMPI.Gender = gcPerson.Sex
                             gcEMPI.PersonNbr = gcPerson.PersonNbr
-                            gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.ngdDate, True)
+                            gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.mmFormatDate, True)
                             gcEMPI.SSN = gcPerson.SSN
                             .ProcessOtherEnabledMPIs(msPersonID)
                         ElseIf .TrustedLinkInd = "M" Or .TrustedLinkInd = "P" Then
@@ -201,7 +201,7 @@ Partial Friend Class frmPersonLookup
                             gcEMPI.MiddleName = gcPerson.MiddleName
                             gcEMPI.Gender = gcPerson.Sex
                             gcEMPI.PersonNbr = gcPerson.PersonNbr
-                            gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.ngdDate, True)
+                            gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.mmFormatDate, True)
                             .ProcessOtherEnabledMPIs(msPersonID)
                         Else
                             ' Not trusted local. Refresh person from external source
@@ -212,7 +212,7 @@ Partial Friend Class frmPersonLookup
                             gcEMPI.MiddleName = gcPerson.MiddleName
                             gcEMPI.Gender = gcPerson.Sex
                             gcEMPI.PersonNbr = gcPerson.PersonNbr
-                            gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.ngdDate, True)
+                            gcEMPI.DOB = gcODBC.DBFormat(gcPerson.BirthDate, TransTypeFormat.mmFormatDate, True)
                             gcEMPI.SSN = gcPerson.SSN
                             .ProcessOtherEnabledMPIs(msPersonID)
                         End If

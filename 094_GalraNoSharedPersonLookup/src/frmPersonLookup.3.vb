@@ -117,7 +117,7 @@ Partial Friend Class frmPersonLookup
                     bReturn = True
 
                     'Check whether View By = Specialty, then check for Specialty or Rendering
-                ElseIf gcMisc.MMGetCurrentComboValue(cboViewBy, 1, cboViewBy.ListIndex).Equals(CStr(ViewByDefaultValues.ngViewByProviderSpecialties)) _
+                ElseIf gcMisc.MMGetCurrentComboValue(cboViewBy, 1, cboViewBy.ListIndex).Equals(CStr(ViewByDefaultValues.ngViewByProviderSpecialty)) _
                     AndAlso (((cboSpecialty.ListIndex <> -1) And Not (cboSpecialty.Text = vbNullString)) Or ((cboRendering.ListIndex <> -1) And Not (cboRendering.Text = vbNullString))) Then
                     ' Column 1 of cboViewBy is compared with the enum's numeric value as text.
                     ' Each View By mode accepts only its own filters. For example, Location view

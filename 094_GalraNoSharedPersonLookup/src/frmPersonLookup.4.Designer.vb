@@ -222,7 +222,7 @@ Partial Class frmPersonLookup
         Me.lstUDSearch.Location = New System.Drawing.Point(16, 464)
         Me.lstUDSearch.Name = "lstUDSearch"
         Me.lstUDSearch.Parent = Me
-        Me.lstUDSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.MITAREX_COL_TEXT_VBS_LEFT
+        Me.lstUDSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstUDSearch.ScrollTips = False
         Me.lstUDSearch.Size = New System.Drawing.Size(45, 33)
         Me.lstUDSearch.TabIndex = 131
@@ -242,7 +242,7 @@ Partial Class frmPersonLookup
         Me.lstSearch.Location = New System.Drawing.Point(210, 436)
         Me.lstSearch.Name = "lstSearch"
         Me.lstSearch.Parent = Me
-        Me.lstSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.MITAREX_COL_TEXT_VBS_LEFT
+        Me.lstSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstSearch.ScrollTips = False
         Me.lstSearch.Size = New System.Drawing.Size(45, 33)
         Me.lstSearch.TabIndex = 39
@@ -312,7 +312,7 @@ Partial Class frmPersonLookup
         Me.lstListing.Location = New System.Drawing.Point(36, 17)
         Me.lstListing.Name = "lstListing"
         Me.lstListing.Parent = Me.fraSearchResults
-        Me.lstListing.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.MITAREX_COL_TEXT_VBS_LEFT
+        Me.lstListing.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstListing.ScrollTips = False
         Me.lstListing.Size = New System.Drawing.Size(679, 222)
         Me.lstListing.TabIndex = 15
@@ -964,7 +964,7 @@ Partial Class frmPersonLookup
         Me.cboCategory.BulkUpdate = False
         Me.cboCategory.CalledFromTasking = False
         Me.cboCategory.CheckList = False
-        Me.cboCategory.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboCategory.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboCategory.GrandeItemList = False
         Me.cboCategory.Indented = False
         Me.cboCategory.Location = New System.Drawing.Point(8, 32)
@@ -985,7 +985,7 @@ Partial Class frmPersonLookup
         Me.cboDocType.BulkUpdate = False
         Me.cboDocType.CalledFromTasking = False
         Me.cboDocType.CheckList = False
-        Me.cboDocType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboDocType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboDocType.GrandeItemList = False
         Me.cboDocType.Indented = False
         Me.cboDocType.Location = New System.Drawing.Point(175, 33)
@@ -1672,7 +1672,7 @@ Partial Class frmPersonLookup
         Me.cboJobType.BulkUpdate = False
         Me.cboJobType.CalledFromTasking = False
         Me.cboJobType.CheckList = False
-        Me.cboJobType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboJobType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboJobType.GrandeItemList = False
         Me.cboJobType.Indented = False
         Me.cboJobType.Location = New System.Drawing.Point(197, 30)
@@ -1955,7 +1955,7 @@ Partial Class frmPersonLookup
         Me.cboSex.BulkUpdate = False
         Me.cboSex.CalledFromTasking = False
         Me.cboSex.CheckList = False
-        Me.cboSex.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboSex.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboSex.GrandeItemList = False
         Me.cboSex.Indented = False
         Me.cboSex.Location = New System.Drawing.Point(175, 71)
@@ -1976,7 +1976,7 @@ Partial Class frmPersonLookup
         Me.cboViewBy.BulkUpdate = False
         Me.cboViewBy.CalledFromTasking = False
         Me.cboViewBy.CheckList = False
-        Me.cboViewBy.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboViewBy.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboViewBy.GrandeItemList = False
         Me.cboViewBy.Indented = False
         Me.cboViewBy.Location = New System.Drawing.Point(10, 111)
@@ -1997,7 +1997,7 @@ Partial Class frmPersonLookup
         Me.cboSpecialty.BulkUpdate = False
         Me.cboSpecialty.CalledFromTasking = False
         Me.cboSpecialty.CheckList = False
-        Me.cboSpecialty.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboSpecialty.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboSpecialty.GrandeItemList = False
         Me.cboSpecialty.Indented = False
         Me.cboSpecialty.Location = New System.Drawing.Point(130, 111)
@@ -2018,7 +2018,7 @@ Partial Class frmPersonLookup
         Me.cboExtType.BulkUpdate = False
         Me.cboExtType.CalledFromTasking = False
         Me.cboExtType.CheckList = False
-        Me.cboExtType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboExtType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboExtType.GrandeItemList = False
         Me.cboExtType.Indented = False
         Me.cboExtType.Location = New System.Drawing.Point(366, 111)
@@ -2039,7 +2039,7 @@ Partial Class frmPersonLookup
         Me.cboRendering.BulkUpdate = False
         Me.cboRendering.CalledFromTasking = False
         Me.cboRendering.CheckList = False
-        Me.cboRendering.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboRendering.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboRendering.GrandeItemList = False
         Me.cboRendering.Indented = False
         Me.cboRendering.Location = New System.Drawing.Point(130, 111)
@@ -2060,7 +2060,7 @@ Partial Class frmPersonLookup
         Me.cboSearchBy.BulkUpdate = False
         Me.cboSearchBy.CalledFromTasking = False
         Me.cboSearchBy.CheckList = False
-        Me.cboSearchBy.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboSearchBy.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboSearchBy.GrandeItemList = False
         Me.cboSearchBy.Indented = False
         Me.cboSearchBy.Location = New System.Drawing.Point(322, 71)
@@ -2081,7 +2081,7 @@ Partial Class frmPersonLookup
         Me.cboEnrollStatus.BulkUpdate = False
         Me.cboEnrollStatus.CalledFromTasking = False
         Me.cboEnrollStatus.CheckList = False
-        Me.cboEnrollStatus.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboEnrollStatus.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboEnrollStatus.GrandeItemList = False
         Me.cboEnrollStatus.Indented = False
         Me.cboEnrollStatus.Location = New System.Drawing.Point(168, 151)
@@ -2102,7 +2102,7 @@ Partial Class frmPersonLookup
         Me.cboLocation.BulkUpdate = False
         Me.cboLocation.CalledFromTasking = False
         Me.cboLocation.CheckList = False
-        Me.cboLocation.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.MITAREX_COMBO_DROPLIST
+        Me.cboLocation.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboLocation.GrandeItemList = False
         Me.cboLocation.Indented = False
         Me.cboLocation.Location = New System.Drawing.Point(130, 111)

@@ -549,7 +549,7 @@ Partial Friend Class frmPersonLookup
 
                         ' For the EPM source the status is set to add before editing, because the
                         ' search mode is always external MPI in this branch.
-                        If geSource = SourceApplication.EPM Then
+                        If geSource = SourceApplication.ngSourceEPM Then
                             If meSearchMode = SearchMode.ngSearchExternalMPI Then
                                 meSearchStatus = LookupSearchStatus.ngSearchAdd
                             Else
@@ -602,7 +602,7 @@ Partial Friend Class frmPersonLookup
 
                         ' A person ID returned from the editor means a record now exists, so the
                         ' status moves to files.
-                        If geSource = SourceApplication.EPM Then
+                        If geSource = SourceApplication.ngSourceEPM Then
                             If meSearchMode = SearchMode.ngSearchExternalMPI _
                                     And msPersonID <> vbNullString Then
                                 meSearchStatus = LookupSearchStatus.ngSearchFiles
@@ -649,7 +649,7 @@ Partial Friend Class frmPersonLookup
                             End If
                             ' For the EPM source the status becomes files before editing, whatever
                             ' the editor returns.
-                            If geSource = SourceApplication.EPM Then
+                            If geSource = SourceApplication.ngSourceEPM Then
                                 meSearchStatus = LookupSearchStatus.ngSearchFiles
                             End If
                             If mePrevSearchMode = SearchMode.ngSearchPatients Then

@@ -52,7 +52,7 @@ Partial Friend Class frmPersonLookup
                     sCondition = " and pt.preferred_provider_id = '" & gcMisc.MMGetCurrentComboValue(cboRendering, 1, cboRendering.ListIndex) & "' "
                     sCondition = sCondition & " and pt.preferred_provider_id = pm.provider_id "
                 End If
-            Case CStr(ViewByDefaultValues.ngViewPrimaryProvider)
+            Case CStr(ViewByDefaultValues.ngViewByPrimaryCareProvider)
                 If cboRendering.ListIndex > -1 Then
                     sCondition = " and per.primarycare_prov_id = '" & gcMisc.MMGetCurrentComboValue(cboRendering, 1, cboRendering.ListIndex) & "' "
                     sCondition = sCondition & " and per.primarycare_prov_id = pm.provider_id "

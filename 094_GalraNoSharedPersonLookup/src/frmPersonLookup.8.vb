@@ -292,7 +292,7 @@ Partial Friend Class frmPersonLookup
 
                 '--- Search on Medrec if medrec is provided
                 If gcMisc.MMGetCurrentComboValue(cboSearchBy, 1, cboSearchBy.ListIndex).Equals(CStr(1)) AndAlso txtMedRec.Text <> vbNullString Then
-                    sTemp = " and per.person_nbr = '" & gcODBC.DBCheckSingleQuotes(Right(gcMisc.PadString(txtMedRec.Text, " ", 12), 12)) & "' "
+                    sTemp = " and per.person_nbr = '" & gcODBC.DBCheckSingleQuotes(Strings.Right(gcMisc.PadString(txtMedRec.Text, " ", 12), 12)) & "' "
                     sFrom = sFrom & sTemp
                     bSSNSearched = True
                 End If
@@ -316,7 +316,7 @@ Partial Friend Class frmPersonLookup
                         bSSNSearched = True
 
                         '--pex joined to per in table build when criteria is blank
-                        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ExternalMpi And gcEMPI.ValidExternalSetup = True Then
+                        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.ValidExternalSetup = True Then
                             sTemp = " LEFT OUTER JOIN person_external_xref pex " & IIf(gcODBC.DBMS = DBMSList.ngSQLServer, "(nolock)", vbNullString) _
                                 & " ON per.person_id = pex.person_id " _
                                 & "and pex.external_system_id = " & gcEMPI.ExtSysId & " "
@@ -324,7 +324,7 @@ Partial Friend Class frmPersonLookup
                         End If
                     Else
                         '--pex joined to per in table build when criteria is blank
-                        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ExternalMpi And gcEMPI.ValidExternalSetup = True Then
+                        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.ValidExternalSetup = True Then
                             sTemp = " LEFT OUTER JOIN person_external_xref pex " & IIf(gcODBC.DBMS = DBMSList.ngSQLServer, "(nolock)", vbNullString) _
                                 & " ON per.person_id = pex.person_id " _
                                 & "and pex.external_system_id = " & gcEMPI.ExtSysId & " "
@@ -332,7 +332,7 @@ Partial Friend Class frmPersonLookup
                         End If
                     End If
                 Else
-                    If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ExternalMpi And gcEMPI.ValidExternalSetup = True And Len(Trim(txtExternalID.Text)) = 0 Then
+                    If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.ValidExternalSetup = True And Len(Trim(txtExternalID.Text)) = 0 Then
                         '--pex joined to per in table build when criteria is blank
                         sTemp = " LEFT OUTER JOIN person_external_xref pex " & IIf(gcODBC.DBMS = DBMSList.ngSQLServer, "(nolock)", vbNullString) _
                                 & " ON per.person_id = pex.person_id " _
@@ -343,22 +343,22 @@ Partial Friend Class frmPersonLookup
 
 
                 '-- Search on EXT ID and Account Type (IF it's not the EMPI method.)
-                If Len(Trim(txtExternalID.Text)) > 0 And gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ExternalMpi And gcEMPI.ValidExternalSetup = True Then
+                If Len(Trim(txtExternalID.Text)) > 0 And gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.ValidExternalSetup = True Then
                     '--pex added when 'View all by' is blank
-                    .Table = .Table & " INNER JOIN person_external_xref pex " & IIf(gcODBC.DBMS = DBMSList.ngSQLServer, "(nolock)", vbNullString) & " ON per.person_id = pex.person_id AND right('0000000000000000000000000000000000000000' " & gcODBC.GetDBConcat & " ltrim(rtrim(pex.external_id)),40) = '" & gcODBC.DBCheckSingleQuotes(Right(gcMisc.PadString(txtExternalID.Text, "0", 40), 40)) & "'"
+                    .Table = .Table & " INNER JOIN person_external_xref pex " & IIf(gcODBC.DBMS = DBMSList.ngSQLServer, "(nolock)", vbNullString) & " ON per.person_id = pex.person_id AND right('0000000000000000000000000000000000000000' " & gcODBC.GetDBConcat & " ltrim(rtrim(pex.external_id)),40) = '" & gcODBC.DBCheckSingleQuotes(Strings.Right(gcMisc.PadString(txtExternalID.Text, "0", 40), 40)) & "'"
                     .Table = .Table & "   AND pex.external_system_id = '" & gcMisc.MMGetCurrentComboValue(cboExtType, 1, cboExtType.ListIndex) & "'"
 
                     '-- Search on external id and external type id.
-                ElseIf cboExtType.ListIndex <> -1 And Len(Trim(txtExternalID.Text)) > 0 And gcEMPI.MPIMode <> NGCEMPI.ngMPIMode.ExternalMpi Then
+                ElseIf cboExtType.ListIndex <> -1 And Len(Trim(txtExternalID.Text)) > 0 And gcEMPI.MPIMode <> NGCEMPI.ngMPIMode.ngMPIModeExternal Then
                     '--pex added when 'View all by' is not blank
                     .Table = .Table & " INNER JOIN person_external_xref pex " & IIf(gcODBC.DBMS = DBMSList.ngSQLServer, "(nolock)", vbNullString) & " ON per.person_id = pex.person_id "
-                    .Table = .Table & "   AND right('0000000000000000000000000000000000000000' " & gcODBC.GetDBConcat & " ltrim(rtrim(pex.external_id)),40) = '" & gcODBC.DBCheckSingleQuotes(Right(gcMisc.PadString(txtExternalID.Text, "0", 40), 40)) & "' and pex.external_system_id = '" & gcMisc.MMGetCurrentComboValue(cboExtType, 1, cboExtType.ListIndex) & "'"
+                    .Table = .Table & "   AND right('0000000000000000000000000000000000000000' " & gcODBC.GetDBConcat & " ltrim(rtrim(pex.external_id)),40) = '" & gcODBC.DBCheckSingleQuotes(Strings.Right(gcMisc.PadString(txtExternalID.Text, "0", 40), 40)) & "' and pex.external_system_id = '" & gcMisc.MMGetCurrentComboValue(cboExtType, 1, cboExtType.ListIndex) & "'"
 
                     '-- Search on external id.
-                ElseIf Len(Trim(txtExternalID.Text)) > 0 And gcEMPI.MPIMode <> NGCEMPI.ngMPIMode.ExternalMpi Then
+                ElseIf Len(Trim(txtExternalID.Text)) > 0 And gcEMPI.MPIMode <> NGCEMPI.ngMPIMode.ngMPIModeExternal Then
                     '--pex added when 'View all by' is not blank
                     .Table = .Table & " INNER JOIN person_external_xref pex " & IIf(gcODBC.DBMS = DBMSList.ngSQLServer, "(nolock)", vbNullString) & " ON per.person_id = pex.person_id "
-                    .Table = .Table & "   AND right('0000000000000000000000000000000000000000' " & gcODBC.GetDBConcat & " ltrim(rtrim(pex.external_id)),40) = '" & gcODBC.DBCheckSingleQuotes(Right(gcMisc.PadString(txtExternalID.Text, "0", 40), 40)) & "'"
+                    .Table = .Table & "   AND right('0000000000000000000000000000000000000000' " & gcODBC.GetDBConcat & " ltrim(rtrim(pex.external_id)),40) = '" & gcODBC.DBCheckSingleQuotes(Strings.Right(gcMisc.PadString(txtExternalID.Text, "0", 40), 40)) & "'"
 
                 End If
 
@@ -563,7 +563,7 @@ Partial Friend Class frmPersonLookup
                 .Columns = .Columns & sTemp
 
                 '-- (COLUMN 24) if the external MPI is active then get the EXTERNAL_ID.
-                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ExternalMpi And gcEMPI.ValidExternalSetup = True Then
+                If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.ValidExternalSetup = True Then
                     If mbSearchNonPersonImages = False Then
                         .Columns = .Columns & ", null, pex.external_id, null "
                     Else
@@ -776,7 +776,7 @@ Partial Friend Class frmPersonLookup
                 GoTo ExitSub
             End If
 
-            If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ExternalMpi And _
+            If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And _
                 (((meSearchMode = SearchMode.ngSearchPersons Or meSearchMode = SearchMode.ngSearchPatients _
                 Or meSearchMode = SearchMode.ngSearchChartDetails Or meSearchMode = SearchMode.ngSearchNewPatient Or meSearchMode = SearchMode.ngSearchExternalMPI _
                 Or meSearchMode = SearchMode.ngSearchRelationship Or meSearchMode = SearchMode.ngSearchContact Or meSearchMode = SearchMode.ngSearchHOH _

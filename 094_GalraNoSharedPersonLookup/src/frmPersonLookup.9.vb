@@ -80,7 +80,7 @@ Partial Friend Class frmPersonLookup
 		If Trim(txtL4DSSN.Text) <> vbNullString Then sMsgData = sMsgData & ", (Secured SSN): " & Trim(txtL4DSSN.Text)
 		If cboEnrollStatus.ListIndex <> -1 Then sMsgData = sMsgData & ", (Enroll Status): " & Trim(cboEnrollStatus.Text)
 		'Trim first comma
-		If (Left(sMsgData, 1) = vbNullString) Or (Left(sMsgData, 1) = ",") Then sMsgData = Right(sMsgData, Len(sMsgData) - 2)
+		If (Strings.Left(sMsgData, 1) = vbNullString) Or (Strings.Left(sMsgData, 1) = ",") Then sMsgData = Strings.Right(sMsgData, Len(sMsgData) - 2)
 		' The event gets its own layer, which is removed after Save and Clear so that
 		' gcSigEvents.MMLayers is left as before.
 		moLayer = gcSigEvents.MMLayers.Add(Nothing)
@@ -268,7 +268,7 @@ ErrHandler:
 
 		' The OK button replaces Open only for ICS when a document type or category filter
 		' changed, or when a non-person search has text.
-		If geSource = SourceApplication.ICS And (mbDocTypeDirty Or mbCategoryDirty Or (mbSearchNonPersonImages = True And Me.txtIcsSearch.Text <> vbNullString)) Then
+		If geSource = SourceApplication.ngSourceICS And (mbDocTypeDirty Or mbCategoryDirty Or (mbSearchNonPersonImages = True And Me.txtIcsSearch.Text <> vbNullString)) Then
 			Me.cmdOK.Visible = True
 			Me.cmdOpen.Visible = False
 			Me.cmdOpen.Enabled = False
@@ -289,7 +289,7 @@ ErrHandler:
 		mbDontAddLast = True
 
 		' The list is sorted on column 30 before the scan, so the arrays are filled in that order.
-		mclstListing.SortDependents(-1, 30, ListBoxSort.Ascending, False, "")
+		mclstListing.SortDependents(-1, 30, ListBoxSort.sortAscending, False, "")
 
 		For mlIndex = 0 To mlLastIndex
 			mbDontAdd = False
@@ -343,7 +343,7 @@ ErrHandler:
 		Next
 
 		' Left drops the trailing comma left by the loop.
-		If msList <> vbNullString Then msRetVal = "(" & Left(msList, Len(msList) - 1) & ")"
+		If msList <> vbNullString Then msRetVal = "(" & Strings.Left(msList, Len(msList) - 1) & ")"
 		Return msRetVal
 
 	End Function

@@ -35,11 +35,6 @@ Partial Friend Class frmPersonLookup
 	Public ToolTip1 As System.Windows.Forms.ToolTip
 	Friend WithEvents txtOrderNbr As System.Windows.Forms.TextBox
 
-	''' <summary>
-	''' Windows message 0x100 (256), sent when a key is pressed. The s suffix types the literal as
-	''' Short, which widens to Integer without loss.
-	''' </summary>
-	Private Const WM_KEYDOWN As Integer = &H100s
 
 	'Constants for Top Level Scoping
 	Const ngSystemLevelScoping As Short = 0
@@ -275,8 +270,6 @@ Partial Friend Class frmPersonLookup
 	'Editable variables
 	Private meSearchStatus As LookupSearchStatus 'Holds search results constant
 	Private msPersonID As String 'Holds selected record's person id
-	Private msFirstName As String 'Holds selected record's Firstname
-	Private msMiddleName As String 'Holds selected record's MI
 	Private msPatientPersonID As String 'Holds selected record's Patient person id
 	Private msEncID As String 'Holds selected record's encounter ID
 	Private miPersonStatus As Short 'Holds 0(new), 1(modify), 2(delete), 3(both)
@@ -285,7 +278,6 @@ Partial Friend Class frmPersonLookup
 	Private mbHideArrow As Boolean 'Holds True(Arrow) or False(No Arrow)
 	Private mbSearchOnly As Boolean 'Holds True(Search Only) or False(No)
 	Private mbReturnPatientsOnly As Boolean 'Holds True(Return patients only) or False(Not return just patients)
-	Private msEnrollStatus As String 'Holds Enroll Status Sent(i.e-PBA)
 	'Private variables for Ics results
 	Private msCategoryId As String
 	Private msDocTypeId As String
@@ -294,19 +286,6 @@ Partial Friend Class frmPersonLookup
 	Private msDocumentId As String 'hold the selected inventory image's docid
 	Private mbReturnAllResults As Boolean 'Private variable for performing last OPK ICS search
 	Private mbNextMDEnabled As Boolean 'Enterprise connected to NextMD.
-	Private msPrevName As String 'Holds values(for search return) while in Pat Link managment process index ( v5.7)
-	''' <summary>
-	''' VB.NET applies the trailing As String to every name in the list, so all seven are Strings,
-	''' not Objects as VB6 would make the earlier ones. The same holds for the list on the next
-	''' line.
-	''' </summary>
-	Private msCity As String
-	Private msAddress1 As String
-	Private msZip As String
-	Private msMothersMaidenName As String
-	Private msHomePhone As String
-	Private msMedRec As String
-	Private msPolicyNbr, msEncounterNbr, msBirthDate, msGender As String
 	Private msEntPatientInd As String 'value of enterprise_patient_ind from tlkpdataservers
 	Private mbEntChartInd As Boolean 'Is the Enterprise Chart Used
 	Private msDefEntChartInd As String 'ecas default value for dataserver

@@ -493,7 +493,7 @@ Partial Friend Class frmAMPerson
         ' with no edits. Without a person id it is inserted. Otherwise it is updated only when
         ' ApplyRelationsAddressChange returns True; the change tracking runs only after a
         ' successful update.
-        If mbDirty Or (gcEMPI.MPIMode = ExternalMpi.NGCEMPI.ngMPIMode.External_MPI And meMode = frmAMPerson.ModificationMode.ngAddPerson) Then
+        If mbDirty Or (gcEMPI.MPIMode = ExternalMpi.NGCEMPI.ngMPIMode.ngMPIModeExternal And meMode = frmAMPerson.ModificationMode.ngAddPerson) Then
             If meMode = frmAMPerson.ModificationMode.ngAddPerson Or msPersonID = vbNullString Then
                 If Not InsertPerson() Then
                     cmdOK.Enabled = True

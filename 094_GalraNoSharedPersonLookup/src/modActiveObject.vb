@@ -184,7 +184,7 @@ Friend Module modActiveObject
 
             ' A return of -1 is treated as no selection. Otherwise it is the ID given to AddItem
             ' for the chosen entry.
-            lRetval = .PopupMenu(cButton:=cButton)
+            lRetval = .PopupMenu(oControl:=cButton)
 
         End With
 
@@ -205,7 +205,7 @@ Friend Module modActiveObject
                 Case ActiveObjectSource.mmAOPeopleSource
                     ' The person lookup form stays open only when running under EPM. Otherwise it
                     ' is closed before the person form opens.
-                    bKeepPLOpen = (geSource = SourceApplication.mmSourceEPM)
+                    bKeepPLOpen = (geSource = SourceApplication.ngSourceEPM)
                     If Not bKeepPLOpen Then
                         If FormLoaded("frmPersonLookup") Then
                             Application.OpenForms("frmPersonLookup").Close()
@@ -448,7 +448,7 @@ ErrorHandler:
                 .List(1).Text = .List(1).Text & Space(5) & "[" & gcActiveAccount.AccountName & "]" & vbTab & "Ctrl+Shift+F8"
             End If
 
-            lRetval = .PopupMenu(cButton:=cButton)
+            lRetval = .PopupMenu(oControl:=cButton)
 
         End With
 
@@ -690,7 +690,7 @@ ErrorHandler:
                 ' The person lookup form stays open only when running under EPM. Otherwise it is
                 ' closed before the person form opens.
                 Case ActiveObjectSource.mmAOPeopleSource
-                    bKeepPLOpen = (geSource = SourceApplication.mmSourceEPM)
+                    bKeepPLOpen = (geSource = SourceApplication.ngSourceEPM)
                     If Not bKeepPLOpen Then
                         If FormLoaded("frmPersonLookup") Then
                             Application.OpenForms("frmPersonLookup").Close()

@@ -216,7 +216,7 @@ Partial Public Class MITAREXReportMisc
                 ' The caller window is told to refresh only when the options screen reports a
                 ' change. None of the option values are read back here.
                 If .RefreshReport Then
-                    Call mcPlaybook.MMPostMessage(myReportsDeskMsg, , CInt(mlCallerhWnd))
+                    Call mcPlaybook.MMPostMessage(GalraNo.Epm.Components.Playbook.QBCalls.mmWRRefreshReportOptions, Nothing, CInt(mlCallerhWnd))
                 End If 
             End With 
         Case ModeReportHeadFoot

@@ -83,9 +83,9 @@ Partial Public Class MITAREXReportMisc
                 ' Single quotes are doubled so the ID stays inside the SQL literal.
                 .Where = "WHERE report_id = '" & Replace(sID, "'", "''") & "'"
                 .FormatCol(1) = TransTypeFormat.NGCONVDATETIMEMIL
-                .FormatCol(2) = TransTypeFormat.NGNUMBERINTEGER
+                .FormatCol(2) = TransTypeFormat.mmFormatInt
                 .FormatCol(3) = TransTypeFormat.NGCONVDATETIMEMIL
-                .FormatCol(4) = TransTypeFormat.NGNUMBERINTEGER
+                .FormatCol(4) = TransTypeFormat.mmFormatInt
             End With
             ' sRows is indexed (column, row). Columns follow the order in .Columns and rows
             ' start at 1.
@@ -174,53 +174,53 @@ Partial Public Class MITAREXReportMisc
                 ' name is used only when no original name is set.
                 .Vars(5) = IIf(mcRptProps.ReportOrigName = Nothing, mcRptProps.ReportName, mcRptProps.ReportOrigName)
                 .Vars(6) = mcRptProps.ReportType
-                .VarFormat(6) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(6) = TransTypeFormat.mmFormatInt
                 .Vars(7) = mcHeader.MainTitle
                 .Vars(8) = mcHeader.MainTitleAlign
-                .VarFormat(8) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(8) = TransTypeFormat.mmFormatInt
                 .Vars(9) = mcHeader.MainTitleFilter
                 .Vars(10) = mcHeader.ReportTitle
                 .Vars(11) = mcHeader.ReportTitleAlign
-                .VarFormat(11) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(11) = TransTypeFormat.mmFormatInt
                 .Vars(12) = mcHeader.ReportTitleFilter
                 .Vars(13) = mcHeader.SubTitle
                 .Vars(14) = mcHeader.SubTitleAlign
-                .VarFormat(14) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(14) = TransTypeFormat.mmFormatInt
                 .Vars(15) = mcHeader.SubTitleFilter
                 .Vars(16) = mcHeader.DatePreparedFormat
                 .Vars(17) = mcHeader.DatePreparedAlign
-                .VarFormat(17) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(17) = TransTypeFormat.mmFormatInt
                 .Vars(18) = mcHeader.PageNumFormat
                 .Vars(19) = mcHeader.PageNumAlign
-                .VarFormat(19) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(19) = TransTypeFormat.mmFormatInt
                 .Vars(20) = IIf(mcHeader.PracticeName, "Y", "N")
                 .Vars(21) = mcHeader.PracticeNameAlign
-                .VarFormat(21) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(21) = TransTypeFormat.mmFormatInt
                 .Vars(22) = IIf(mcHeader.PracticeLogo, "Y", "N")
                 .Vars(23) = mcHeader.PracticeLogoAlign
-                .VarFormat(23) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(23) = TransTypeFormat.mmFormatInt
 
                 .Vars(24) = mcFooter.FreeForm
                 .Vars(25) = mcFooter.FreeFormAlign
-                .VarFormat(25) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(25) = TransTypeFormat.mmFormatInt
                 .Vars(26) = mcFooter.DatePreparedFormat
                 .Vars(27) = mcFooter.DatePreparedAlign
-                .VarFormat(27) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(27) = TransTypeFormat.mmFormatInt
 
                 .Vars(28) = mcFooter.PageNumFormat
                 .Vars(29) = mcFooter.PageNumAlign
-                .VarFormat(29) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(29) = TransTypeFormat.mmFormatInt
                 .Vars(30) = mcRptProps.DrillType
-                .VarFormat(30) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(30) = TransTypeFormat.mmFormatInt
                 .Vars(31) = mcRptProps.DrillColumn
-                .VarFormat(31) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(31) = TransTypeFormat.mmFormatInt
                 .Vars(32) = mcRptProps.ReportPrintAlignment
-                .VarFormat(32) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(32) = TransTypeFormat.mmFormatInt
                 .Vars(33) = IIf(mcRptProps.ReportPrintLandscape, "Y", "N")
                 .Vars(34) = IIf(mcRptProps.ReportEncounters, "Y", "N")
                 .Vars(35) = IIf(mcRptProps.ReportInvoices, "Y", "N")
                 .Vars(36) = mcRptProps.ReportNegNumbersFormat
-                .VarFormat(36) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(36) = TransTypeFormat.mmFormatInt
                 .Vars(37) = IIf(mcRptProps.ReportNumbersNoCents, "Y", "N")
                 .Vars(38) = IIf(mcRptProps.ReportNumbersNoZeros, "Y", "N")
                 .Vars(39) = IIf(mcRptProps.ReportSelfPay, "Y", "N")
@@ -252,11 +252,11 @@ Partial Public Class MITAREXReportMisc
                 .Vars(53) = cd
                 .VarFormat(53) = TransTypeFormat.NGDATETIMEMILJULIAN
                 .Vars(54) = cu
-                .VarFormat(54) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(54) = TransTypeFormat.mmFormatInt
                 .Vars(55) = md
                 .VarFormat(55) = TransTypeFormat.NGDATETIMEMILJULIAN
                 .Vars(56) = mu
-                .VarFormat(56) = TransTypeFormat.NGNUMBERINTEGER
+                .VarFormat(56) = TransTypeFormat.mmFormatInt
 
                 ' du stays -1 unless a saved last-run timestamp was read, so a new report, or
                 ' a replaced one that was never run, gets Nothing in both last-run columns.
@@ -266,13 +266,13 @@ Partial Public Class MITAREXReportMisc
                     .VarFormat(57) = TransTypeFormat.NGDATETIMEMILJULIAN
 
                     .Vars(58) = du
-                    .VarFormat(58) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(58) = TransTypeFormat.mmFormatInt
                 Else
                     .Vars(57) = Nothing
-                    .VarFormat(57) = TransTypeFormat.NGSTRING
+                    .VarFormat(57) = TransTypeFormat.mmFormatText
 
                     .Vars(58) = Nothing
-                    .VarFormat(58) = TransTypeFormat.NGSTRING
+                    .VarFormat(58) = TransTypeFormat.mmFormatText
                 End If
                 .Vars(59) = IIf(mbReportDefinitions, "Y", "N")
 
@@ -308,7 +308,7 @@ Partial Public Class MITAREXReportMisc
                         .Vars(1) = mcMisc.PracticeID
                         .Vars(2) = sReportID
                         .Vars(3) = macTempTbls(tiRv).TempTblType
-                        .VarFormat(3) = TransTypeFormat.NGNUMBERINTEGER
+                        .VarFormat(3) = TransTypeFormat.mmFormatInt
                         .Vars(4) = IIf(macTempTbls(tiRv).TempTblAll, "Y", "N")
                         .Vars(5) = macTempTbls(tiRv).TempTblFilterVal
                         .Vars(6) = IIf(macTempTbls(tiRv).TempTblFilterNotExist, "Y", "N")
@@ -347,7 +347,7 @@ Partial Public Class MITAREXReportMisc
                                     .Vars(1) = mcMisc.PracticeID
                                     .Vars(2) = sReportID
                                     .Vars(3) = macTempTbls(tiRv).TempTblType
-                                    .VarFormat(3) = TransTypeFormat.NGNUMBERINTEGER
+                                    .VarFormat(3) = TransTypeFormat.mmFormatInt
                                     ' Each cell is trimmed and cells are joined with a tab.
                                     ' For example, "12 " and " A" give "12" & vbTab & "A".
                                     Select Case tiCols
@@ -395,37 +395,37 @@ Partial Public Class MITAREXReportMisc
                     ' sequence_nbr is the 1-based array position, so display order is saved by
                     ' position, not by any stored order field.
                     .Vars(3) = tiRv
-                    .VarFormat(3) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(3) = TransTypeFormat.mmFormatInt
                     .Vars(4) = macColumns(tiRv).ColumnName
                     .Vars(5) = macColumns(tiRv).ColumnWidth
-                    .VarFormat(5) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(5) = TransTypeFormat.mmFormatInt
                     .Vars(6) = macColumns(tiRv).ColumnAlign
-                    .VarFormat(6) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(6) = TransTypeFormat.mmFormatInt
                     .Vars(7) = macColumns(tiRv).ColumnFormat
                     .Vars(8) = IIf(macColumns(tiRv).ColumnGroupBy, "Y", "N")
                     .Vars(9) = IIf(macColumns(tiRv).SubTotal, "Y", "N")
                     .Vars(10) = macColumns(tiRv).SubTotalType
-                    .VarFormat(10) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(10) = TransTypeFormat.mmFormatInt
                     .Vars(11) = IIf(macColumns(tiRv).ReportTotal, "Y", "N")
                     .Vars(12) = macColumns(tiRv).ReportTotalType
-                    .VarFormat(12) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(12) = TransTypeFormat.mmFormatInt
                     .Vars(13) = IIf(macColumns(tiRv).PageBreak, "Y", "N")
                     .Vars(14) = IIf(macColumns(tiRv).SkipLine, "Y", "N")
                     .Vars(15) = IIf(macColumns(tiRv).ColumnCount, "Y", "N")
                     .Vars(16) = macColumns(tiRv).EmptyText
                     .Vars(17) = macColumns(tiRv).FilterType
-                    .VarFormat(17) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(17) = TransTypeFormat.mmFormatInt
                     .Vars(18) = macColumns(tiRv).FilterData
                     .Vars(19) = macColumns(tiRv).FilterExp
-                    .VarFormat(19) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(19) = TransTypeFormat.mmFormatInt
                     .Vars(20) = macColumns(tiRv).FilterColumn
                     .Vars(21) = macColumns(tiRv).ColumnType
-                    .VarFormat(21) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(21) = TransTypeFormat.mmFormatInt
                     .Vars(22) = macColumns(tiRv).SortOrder
-                    .VarFormat(22) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(22) = TransTypeFormat.mmFormatInt
                     .Vars(23) = IIf(macColumns(tiRv).SortAsc, "Y", "N")
                     .Vars(24) = macColumns(tiRv).DataColumn
-                    .VarFormat(24) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(24) = TransTypeFormat.mmFormatInt
                     .Vars(25) = IIf(macColumns(tiRv).RepeatColumn, "Y", "N")
                     .Vars(26) = macColumns(tiRv).AggregateCountColumn
                     .Vars(27) = macColumns(tiRv).ColumnGroupByName
@@ -458,17 +458,17 @@ Partial Public Class MITAREXReportMisc
                     .Vars(1) = mcMisc.PracticeID
                     .Vars(2) = sReportID
                     .Vars(3) = tiRv
-                    .VarFormat(3) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(3) = TransTypeFormat.mmFormatInt
                     .Vars(4) = macFilterFields(tiRv).SQLInfo
                     .Vars(5) = macFilterFields(tiRv).DataType
-                    .VarFormat(5) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(5) = TransTypeFormat.mmFormatInt
                     .Vars(6) = macFilterFields(tiRv).FormatString
                     .Vars(7) = macFilterFields(tiRv).DefaultData
                     .Vars(8) = macFilterFields(tiRv).CaptionInfo
                     .Vars(9) = macFilterFields(tiRv).SQLStatement
-                    .VarFormat(9) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(9) = TransTypeFormat.mmFormatInt
                     .Vars(10) = macFilterFields(tiRv).DateType
-                    .VarFormat(10) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(10) = TransTypeFormat.mmFormatInt
                     .Vars(11) = IIf(macFilterFields(tiRv).IncludeFilter, "Y", "N")
                     .Vars(12) = IIf(macFilterFields(tiRv).AgingDate, "Y", "N")
                     .Vars(13) = macFilterFields(tiRv).SpecialtyString
@@ -495,7 +495,7 @@ Partial Public Class MITAREXReportMisc
                     .Vars(3) = macAddendum(tiRv).TextInfo
                     .Vars(4) = macAddendum(tiRv).Position
                     .Vars(5) = tiRv
-                    .VarFormat(5) = TransTypeFormat.NGNUMBERINTEGER
+                    .VarFormat(5) = TransTypeFormat.mmFormatInt
                     .Signature = SignatureFormat.NGSIGCONVERT
                     .GenSQL = True
 
@@ -524,7 +524,7 @@ Partial Public Class MITAREXReportMisc
                 GoTo exitFunction
             End If
             ' The saved notice is posted only after the batch has succeeded.
-            mcPlaybook.MMPostMessage(QBCalls.LETPMSReportSaved, Nothing)
+            mcPlaybook.MMPostMessage(QBCalls.mmWRNewMemorizedReport, Nothing)
 
             Erase trans
             Array.Clear(tbVals, 0, tbVals.Length)

@@ -233,7 +233,7 @@ Partial Public Class MITAREXReportMisc
     ''' </summary>
     Public ReadOnly Property AccessAllMemReports() As Boolean
         Get
-            AccessAllMemReports = mcSecurity.CheckOperation(GalraNo.Epm.Components.Security.PermPosOperation.mmPermPosOpAccessAllMemRpts)
+            AccessAllMemReports = mcSecurity.CheckOperation(GalraNo.Epm.Components.Security.PermPosOperation.ngReportsAccessAllMemReports)
         End Get
     End Property
 
@@ -553,9 +553,9 @@ Partial Public Class MITAREXReportMisc
                     ' contract_payment, 6 is quantity. The loop reads asData(1..6, row) by the
                     ' same positions, so the first six columns must keep this order in both
                     ' branches.
-                    .set_FormatCol(2, Epm.Components.Odbc.TransTypeFormat.mmCurrency)
-                    .set_FormatCol(3, Epm.Components.Odbc.TransTypeFormat.mmCurrency)
-                    .set_FormatCol(6, Epm.Components.Odbc.TransTypeFormat.mmInteger)
+                    .FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.mmFormatMoney
+                    .FormatCol(3) = Epm.Components.Odbc.TransTypeFormat.mmFormatMoney
+                    .FormatCol(6) = Epm.Components.Odbc.TransTypeFormat.mmFormatInt
                 End With
 
                 iFooter = mcMisc.Process(mcODBC.DBLoadArray(oTrans, asData, lColumns, lRowCount, alColumns))
@@ -596,17 +596,17 @@ Partial Public Class MITAREXReportMisc
                             ' the SQL literal.
                             .Where = "where charge_id = '" & Replace(asData(1, lCount), "'", "''") & "'"
                             .VarColumns = "contract_exception_id, contract_allowed, contract_payment"
-                            .set_Vars(1, Trim(asContractDetail(4)))
+                            .Vars(1) = Trim(asContractDetail(4))
                             ' The stored amounts are quantity times the per-unit values in
                             ' asContractDetail(1) and (3). For example, quantity 3 with an
                             ' allowed value of 25.50 stores 76.5. A blank or non-numeric
                             ' quantity makes CInt throw, which jumps to the Catch before the
                             ' batch below runs.
-                            .set_Vars(2, CStr(CInt(asData(6, lCount)) * CDbl(asContractDetail(1))))
-                            .set_Vars(3, CStr(CInt(asData(6, lCount)) * CDbl(asContractDetail(3))))
-                            .set_VarFormat(1, Epm.Components.Odbc.TransTypeFormat.mmString)
-                            .set_VarFormat(2, Epm.Components.Odbc.TransTypeFormat.mmCurrency)
-                            .set_VarFormat(3, Epm.Components.Odbc.TransTypeFormat.mmCurrency)
+                            .Vars(2) = CStr(CInt(asData(6, lCount)) * CDbl(asContractDetail(1)))
+                            .Vars(3) = CStr(CInt(asData(6, lCount)) * CDbl(asContractDetail(3)))
+                            .VarFormat(1) = Epm.Components.Odbc.TransTypeFormat.mmString
+                            .VarFormat(2) = Epm.Components.Odbc.TransTypeFormat.mmFormatMoney
+                            .VarFormat(3) = Epm.Components.Odbc.TransTypeFormat.mmFormatMoney
                             .GenSQL = True
                             iFooter = mcODBC.DBTransSingle(alReply, oTrans, oVar)
                         End With
@@ -631,9 +631,9 @@ Partial Public Class MITAREXReportMisc
                     .Table = sSQLTrans
                     .Columns = "charge_id, contract_allowed, contract_payment, contract_id, use_as_contract_id, quantity "
                     .Where = vbNullString
-                    .set_FormatCol(2, Epm.Components.Odbc.TransTypeFormat.mmCurrency)
-                    .set_FormatCol(3, Epm.Components.Odbc.TransTypeFormat.mmCurrency)
-                    .set_FormatCol(6, Epm.Components.Odbc.TransTypeFormat.mmInteger)
+                    .FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.mmFormatMoney
+                    .FormatCol(3) = Epm.Components.Odbc.TransTypeFormat.mmFormatMoney
+                    .FormatCol(6) = Epm.Components.Odbc.TransTypeFormat.mmFormatInt
 
                 End With
                 iFooter = mcMisc.Process(mcODBC.DBLoadArray(oTrans, asData, lColumns, lRowCount, alColumns))
@@ -660,12 +660,12 @@ Partial Public Class MITAREXReportMisc
                             .Table = sSQLTrans
                             .Where = "where charge_id = '" & Replace(asData(1, lCount), "'", "''") & "'"
                             .VarColumns = "contract_exception_id, contract_allowed, contract_payment"
-                            .set_Vars(1, Trim(asContractDetail(4)))
-                            .set_Vars(2, CStr(CInt(asData(6, lCount)) * CDbl(asContractDetail(1))))
-                            .set_Vars(3, CStr(CInt(asData(6, lCount)) * CDbl(asContractDetail(3))))
-                            .set_VarFormat(1, Epm.Components.Odbc.TransTypeFormat.mmString)
-                            .set_VarFormat(2, Epm.Components.Odbc.TransTypeFormat.mmCurrency)
-                            .set_VarFormat(3, Epm.Components.Odbc.TransTypeFormat.mmCurrency)
+                            .Vars(1) = Trim(asContractDetail(4))
+                            .Vars(2) = CStr(CInt(asData(6, lCount)) * CDbl(asContractDetail(1)))
+                            .Vars(3) = CStr(CInt(asData(6, lCount)) * CDbl(asContractDetail(3)))
+                            .VarFormat(1) = Epm.Components.Odbc.TransTypeFormat.mmString
+                            .VarFormat(2) = Epm.Components.Odbc.TransTypeFormat.mmFormatMoney
+                            .VarFormat(3) = Epm.Components.Odbc.TransTypeFormat.mmFormatMoney
                             .GenSQL = True
                             iFooter = mcODBC.DBTransSingle(alReply, oTrans, oVar)
                         End With

@@ -161,19 +161,19 @@ Partial Friend Class frmReportHeadFoot
 	Private Sub cboFooterPage_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboFooterPage.ClickEvent
 		' When ReportServer is set, footer clicks are not passed on to event settings.
 		If Not mcODBC.ReportServer Then
-			mcEventSettings.UseObject(cboFooterPage, EventAction.KEYPRESS)
+			mcEventSettings.UseObject(cboFooterPage, EventAction.ngEAClickCombo)
 		End If
 	End Sub
 	
 	Private Sub cboFooterDate_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboFooterDate.ClickEvent
 		If Not mcODBC.ReportServer Then
-			mcEventSettings.UseObject(cboFooterDate, EventAction.KEYPRESS)
+			mcEventSettings.UseObject(cboFooterDate, EventAction.ngEAClickCombo)
 		End If
 	End Sub
 	
 	Private Sub cboFooterDateTime_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboFooterDateTime.ClickEvent
 		If Not mcODBC.ReportServer Then
-			mcEventSettings.UseObject(cboFooterDateTime, EventAction.KEYPRESS)
+			mcEventSettings.UseObject(cboFooterDateTime, EventAction.ngEAClickCombo)
 		End If
 	End Sub
 	

@@ -31,7 +31,7 @@ Partial Friend Class frmReportHeadFoot
         Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode And System.Windows.Forms.Keys.KeyCode
         If KeyCode = System.Windows.Forms.Keys.Down Then
             If Not mcODBC.ReportServer Then
-                mcEventSettings.UseObject(cboFooterPage, EventAction.Dropdown)
+                mcEventSettings.UseObject(cboFooterPage, EventAction.ngEADownArrowCombo)
             End If
         End If
     End Sub
@@ -41,7 +41,7 @@ Partial Friend Class frmReportHeadFoot
         Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode And System.Windows.Forms.Keys.KeyCode
         If KeyCode = System.Windows.Forms.Keys.Down Then
             If Not mcODBC.ReportServer Then
-                mcEventSettings.UseObject(cboFooterDate, EventAction.Dropdown)
+                mcEventSettings.UseObject(cboFooterDate, EventAction.ngEADownArrowCombo)
             End If
         End If
     End Sub
@@ -51,7 +51,7 @@ Partial Friend Class frmReportHeadFoot
         Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode And System.Windows.Forms.Keys.KeyCode
         If KeyCode = System.Windows.Forms.Keys.Down Then
             If Not mcODBC.ReportServer Then
-                mcEventSettings.UseObject(cboFooterDateTime, EventAction.Dropdown)
+                mcEventSettings.UseObject(cboFooterDateTime, EventAction.ngEADownArrowCombo)
             End If
         End If
     End Sub
@@ -93,19 +93,19 @@ Partial Friend Class frmReportHeadFoot
     ''' </summary>
     Private Sub cboHeaderPage_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboHeaderPage.ClickEvent
         If Not mcODBC.ReportServer Then
-            mcEventSettings.UseObject(cboHeaderPage, EventAction.ClickEvent)
+            mcEventSettings.UseObject(cboHeaderPage, EventAction.ngEAClickCombo)
         End If
     End Sub
 
     Private Sub cboHeaderDate_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboHeaderDate.ClickEvent
         If Not mcODBC.ReportServer Then
-            mcEventSettings.UseObject(cboHeaderDate, EventAction.ClickEvent)
+            mcEventSettings.UseObject(cboHeaderDate, EventAction.ngEAClickCombo)
         End If
     End Sub
 
     Private Sub cboHeaderDateTime_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboHeaderDateTime.ClickEvent
         If Not mcODBC.ReportServer Then
-            mcEventSettings.UseObject(cboHeaderDateTime, EventAction.ClickEvent)
+            mcEventSettings.UseObject(cboHeaderDateTime, EventAction.ngEAClickCombo)
         End If
     End Sub
 
@@ -126,7 +126,7 @@ Partial Friend Class frmReportHeadFoot
         Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode And System.Windows.Forms.Keys.KeyCode
         If KeyCode = System.Windows.Forms.Keys.Down Then
             If Not mcODBC.ReportServer Then
-                mcEventSettings.UseObject(cboHeaderPage, EventAction.Dropdown)
+                mcEventSettings.UseObject(cboHeaderPage, EventAction.ngEADownArrowCombo)
             End If
         End If
     End Sub
@@ -136,7 +136,7 @@ Partial Friend Class frmReportHeadFoot
         Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode And System.Windows.Forms.Keys.KeyCode
         If KeyCode = System.Windows.Forms.Keys.Down Then
             If Not mcODBC.ReportServer Then
-                mcEventSettings.UseObject(cboHeaderDate, EventAction.Dropdown)
+                mcEventSettings.UseObject(cboHeaderDate, EventAction.ngEADownArrowCombo)
             End If
         End If
     End Sub
@@ -146,7 +146,7 @@ Partial Friend Class frmReportHeadFoot
         Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode And System.Windows.Forms.Keys.KeyCode
         If KeyCode = System.Windows.Forms.Keys.Down Then
             If Not mcODBC.ReportServer Then
-                mcEventSettings.UseObject(cboHeaderDateTime, EventAction.Dropdown)
+                mcEventSettings.UseObject(cboHeaderDateTime, EventAction.ngEADownArrowCombo)
             End If
         End If
     End Sub
@@ -247,7 +247,7 @@ Partial Friend Class frmReportHeadFoot
         ' The default outcome is cancelled. Only a save through cmdOK_Click clears it.
         mbCancelled = True
         mbForceUnload = False
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.ClearCalled, Nothing)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
 

@@ -358,7 +358,7 @@ Friend Class frmReportSave
             ' in several groups to one row.
             .Where = "where sg.group_id = ugx.group_id" & " and sg.enterprise_id = '" & mcODBC.DBCheckSingleQuotes(mcMisc.EnterpriseID) & "'" & " and sg.practice_id = '" & mcODBC.DBCheckSingleQuotes(mcMisc.PracticeID) & "'" & " and um.delete_ind = 'N' " & " and ugx.user_id = um.user_id "
             .OrderBy = "order by um.last_name, um.first_name"
-            .FormatCol(1) = TransTypeFormat.DBCombine
+            .FormatCol(1) = TransTypeFormat.mmFormatFullNameLFM
         End With
         ' Always reads through mcODBC, even when ReportServer is set. This call overwrites
         ' mlNumRows, and the group query below overwrites it again.
@@ -417,7 +417,7 @@ Friend Class frmReportSave
                 mcTrans.Where = "where practice_id = '" & mcODBC.DBCheckSingleQuotes(mcMisc.PracticeID) & "'" & " and (delete_ind IS NULL" & " or delete_ind <> 'Y')"
                 mcTrans.OrderBy = "order by description"
                 moTrans(1) = cboType
-                mcTrans.FormatCol(TransTypeGeneral.Description) = TransTypeFormat.SQL_VARCHAR
+                mcTrans.FormatCol(TransTypeGeneral.Description) = TransTypeFormat.mmFormatText
 
                 If mcODBC.ReportServer Then
                     i = mcMisc.Process(mcODBCRS.DBTransMulti(cboType, mcTrans, miNumCols, mlNumRows))
@@ -569,7 +569,7 @@ Friend Class frmReportSave
         End If
     End Sub
     Private Sub cboAllowedModify_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAllowedModify.ClickEvent
-        mcEventSettings.UseObject(cboAllowedModify, EventSettings.EventAction.DeleteCheck)
+        mcEventSettings.UseObject(cboAllowedModify, EventSettings.EventAction.ngEAClickCombo)
         mbDirty = True
     End Sub
     Private Sub cboAllowedModify_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAllowedModify.CloseUp
@@ -581,7 +581,7 @@ Friend Class frmReportSave
         cboAllowedModify_ClickEvent(cboAllowedModify, New System.EventArgs())
     End Sub
     Private Sub cboAllowedRun_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAllowedRun.ClickEvent
-        mcEventSettings.UseObject(cboAllowedRun, EventSettings.EventAction.DeleteCheck)
+        mcEventSettings.UseObject(cboAllowedRun, EventSettings.EventAction.ngEAClickCombo)
         mbDirty = True
     End Sub
     Private Sub cboAllowedRun_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAllowedRun.CloseUp
@@ -591,7 +591,7 @@ Friend Class frmReportSave
         cboAllowedRun_ClickEvent(cboAllowedRun, New System.EventArgs())
     End Sub
     Private Sub cboAllowedSave_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAllowedSave.ClickEvent
-        mcEventSettings.UseObject(cboAllowedSave, EventSettings.EventAction.DeleteCheck)
+        mcEventSettings.UseObject(cboAllowedSave, EventSettings.EventAction.ngEAClickCombo)
         mbDirty = True
     End Sub
     Private Sub cboAllowedSave_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAllowedSave.CloseUp
@@ -603,7 +603,7 @@ Friend Class frmReportSave
     Private Sub cboType_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboType.ClickEvent
         ' DeleteCheck is skipped for the type combo when ReportServer is set.
         If Not mcODBC.ReportServer Then
-            mcEventSettings.UseObject(cboType, EventSettings.EventAction.DeleteCheck)
+            mcEventSettings.UseObject(cboType, EventSettings.EventAction.ngEAClickCombo)
         End If
         mbDirty = True
     End Sub
@@ -692,7 +692,7 @@ Friend Class frmReportSave
         ' Reset after loading, so values filled in by the load do not count as user edits.
         mbDirty = False 'initialize dirty flag to false
         ValidateData(False)
-        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.DisplayReady, Nothing)
+        mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.mmStatusReady, Nothing)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
     Private Sub FormatForm()
@@ -702,7 +702,7 @@ Friend Class frmReportSave
         lblReportType.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(txtReportDesc.Top) + VB6.PixelsToTwipsY(txtReportDesc.Height) + 75)
         cboType.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(lblReportType.Top) + VB6.PixelsToTwipsY(lblReportType.Height) - 30)
 
-        If mcSecurity.CheckOperation(Security.PermPosOperation.EpmWrkWizReportAllWdToRun) Then
+        If mcSecurity.CheckOperation(Security.PermPosOperation.ngReportsAllowRunMemReportSecure) Then
             ' i counts the permission sections shown, and cmdOK's position below depends on it.
             i = i + 1
             lblAllowedToRun.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(cboType.Top) + VB6.PixelsToTwipsY(cboType.Height) + 75)
@@ -712,7 +712,7 @@ Friend Class frmReportSave
             lblAllowedToRun.Visible = False
         End If
 
-        If mcSecurity.CheckOperation(Security.PermPosOperation.EpmWrkWizReportAllWdToModify) Then
+        If mcSecurity.CheckOperation(Security.PermPosOperation.ngReportsAllowModifyMemReportSecure) Then
             i = i + 1
 
             If lblAllowedToRun.Visible Then
@@ -729,7 +729,7 @@ Friend Class frmReportSave
             lblAllowedToModify.Visible = False
         End If
 
-        If mcSecurity.CheckOperation(Security.PermPosOperation.ReportEditAllowedLists) Then
+        If mcSecurity.CheckOperation(Security.PermPosOperation.ngReportsAllowSaveMemReportSecure) Then
             i = i + 1
             If lblAllowedToRun.Visible And lblAllowedToModify.Visible Then
                 lblAllowedToSave.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(cboAllowedModify.Top) + VB6.PixelsToTwipsY(cboAllowedModify.Height) + 75)

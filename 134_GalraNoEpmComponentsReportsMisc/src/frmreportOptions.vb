@@ -354,7 +354,7 @@ Friend Class frmReportOptions
         mbForceUnload = False
 
         ' Clear the Status Bar
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.msgClear, Nothing)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing)
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
 

@@ -458,6 +458,9 @@ Public Enum TransTypeFormat
     mmTransTypeGUID = mmFormatUniqueIdentifier
     FormatParm_GUID = mmFormatUniqueIdentifier
     ngBinary = mmFormatBinary
+    ' 134 ReportsMisc, no counterpart here: report create/modify/last-run timestamps.
+    NGCONVDATETIMEMIL = 9701
+    NGDATETIMEMILJULIAN = 9702
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -525,6 +528,10 @@ Public Enum SignatureFormat
     ctSIGNOUTPUT = mmSigFull
     SigAll = mmSigFull
     Auto = mmSigFull
+    ' 134 ReportsMisc, no counterpart here: report rows inserted by the save (temp tables,
+    ' addendum lines) and the allowed-user/group rows it writes as its own SQL.
+    NGSIGCONVERT = -9701
+    ctTSReportPractice = -9702
 End Enum
 
 ''' <summary>
