@@ -120,8 +120,8 @@ Friend Class frmInsNbrFormat
             ' Every column outside max(fd.modify_timestamp) has to be listed here, because the max
             ' folds all detail rows of the format into one result row.
             .Where = .Where & " GROUP BY u1.first_name, u1.last_name, u2.first_name, u2.last_name, f.create_timestamp "
-            .FormatCol(3) = GalraNo.Epm.Components.Odbc.TransTypeFormat.TRANS_DATETIME
-            .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.TRANS_DATETIME
+            .FormatCol(3) = GalraNo.Epm.Components.Odbc.TransTypeFormat.MMFormatDateTime
+            .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.MMFormatDateTime
 		End With
 
         mcMisc.Process(mcODBC.DBLoadArray(oLookup, vReturnSet, vColumn, vRow))

@@ -54,7 +54,7 @@ Partial Friend Class frmAMIns
 				.Trans = "select"
 				.Table = "person_payers_pat_pol_nbrs"
 				.Columns = "patient_policy_nbr, patient_copay_amt"
-				.FormatCol(2) = TransTypeFormat.ngFmtMoney
+				.FormatCol(2) = TransTypeFormat.mmFormatMoney
 				' Doubling single quotes keeps an ID such as O'Brien inside the SQL literal as
 				' O''Brien.
 				.Where = "where person_id = '" & Replace(msPatientPersonID, "'", "''") & "' and person_payer_id = '" & Replace(msPersonPayerID, "'", "''") & "'"
@@ -509,7 +509,7 @@ ReorderInsCardListErr:
             .OrderBy = "ORDER BY description"
             ' FormatCol counts from 1, so 5 is copay_amt and 7 is create_timestamp, one more than
             ' the list column index.
-            .FormatCol(5) = TransTypeFormat.ngFmtMoney  'fix nbr format
+            .FormatCol(5) = TransTypeFormat.mmFormatMoney  'fix nbr format
             .FormatCol(7) = TransTypeFormat.ngFmtLocalDateAndTime    'fix nbr format
         End With
 
@@ -531,7 +531,7 @@ ReorderInsCardListErr:
                 .Where = .Where & "UNION ALL " & "SELECT DISTINCT '$' " & mcODBC.GetDBConcat & " cast(copay_amt as varchar(20)), copay_amt, description " & "FROM person_payer_copay " & "WHERE person_payer_id = '" & Replace(msPersonPayerID, "'", "''") & "'"
             End If
             .OrderBy = "ORDER BY description"
-            .FormatCol(2) = TransTypeFormat.ngFmtMoney  'fix nbr format
+            .FormatCol(2) = TransTypeFormat.mmFormatMoney  'fix nbr format
         End With
 
         With mcMisc

@@ -371,7 +371,7 @@ Partial Friend Class frmEligibilityBenefitInfo
                     ' Only encounters with enc_status 'I' are loaded. Any other status leaves the
                     ' fields unchanged.
                     .Where = "WHERE enc_status='I' and enc_id = '" & asSQLData & "'"
-                    .FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.ngDateTime
+                    .FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.MMFormatDateTime
                 End With
                 bSuccess = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asTemp, aiCol, aiRows))
                 If aiRows > 0 Then
@@ -399,7 +399,7 @@ Partial Friend Class frmEligibilityBenefitInfo
                         .Table = "patient_encounter"
                         .Columns = "enc_nbr,billable_timestamp"
                         .Where = "WHERE enc_status='I' and enc_id = '" & asSQLData & "'"
-                        .FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.ngDateTime
+                        .FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.MMFormatDateTime
                     End With
                     bSuccess = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asTemp, aiCol, aiRows))
                     If aiRows > 0 Then
@@ -424,7 +424,7 @@ Partial Friend Class frmEligibilityBenefitInfo
                 .Table = "person_payer_benefit_info"
                 .Columns = "new_benefit"
                 .Where = "WHERE Benefit_info_id =  '" & msBenefitInfoID & "'"
-                .FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.ngDateTime
+                .FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.MMFormatDateTime
             End With
             bSuccess = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asTemp, aiCol, aiRows))
             ' This value gates the encounter prompt in cmdOK_Click.

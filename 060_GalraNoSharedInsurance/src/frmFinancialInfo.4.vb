@@ -42,7 +42,7 @@ Partial Friend Class frmFinancialInfo
 					.Columns = "first_name,middle_name,last_name,ssn,sex,date_of_birth,primarycare_prov_name,policy_nbr,group_name, group_nbr,payer_name,contact_phone"
 					.VarColumns = "ssn"
 					If modInsurance.geSource = Epm.Components.Misc.SourceApplication.Claims Then
-						.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.ngFullName
+						.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.mmFormatFullName
 						.FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.ngpatientDOB
 					Else
 						.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.ngFName
@@ -91,7 +91,7 @@ Partial Friend Class frmFinancialInfo
 						.Where = " "
 
 						If modInsurance.geSource = Epm.Components.Misc.SourceApplication.Claims Then
-							.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.ngFullName
+							.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.mmFormatFullName
 							.FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.ngpatientDOB
 						Else
 							.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.ngFName
@@ -324,26 +324,26 @@ Partial Friend Class frmFinancialInfo
 									If CDbl(laActivityData(4, 1)) = 0 AndAlso laActivityData(3, 1) = "No" Then
 										.SetText(2, 4, "")
 									Else
-										.SetText(2, 4, mcODBC.DBFormat(laActivityData(4, 1), TransTypeFormat.ngMONEY, True))
+										.SetText(2, 4, mcODBC.DBFormat(laActivityData(4, 1), TransTypeFormat.mmFormatMoney, True))
 									End If
 									If CDbl(laActivityData(5, 1)) = 0 AndAlso laActivityData(3, 1) = "No" Then
 										.SetText(2, 5, "")
 									Else
-										.SetText(2, 5, mcODBC.DBFormat(laActivityData(5, 1), TransTypeFormat.ngMONEY, True))
+										.SetText(2, 5, mcODBC.DBFormat(laActivityData(5, 1), TransTypeFormat.mmFormatMoney, True))
 									End If
 									.SetText(2, 6, laActivityData(6, 1)) 'Annual benefit limit apply
 									If CDbl(laActivityData(7, 1)) = 0 AndAlso laActivityData(6, 1) = "No" Then
 										.SetText(2, 7, "")
 									Else
-										.SetText(2, 7, mcODBC.DBFormat(laActivityData(7, 1), TransTypeFormat.ngMONEY, True))
+										.SetText(2, 7, mcODBC.DBFormat(laActivityData(7, 1), TransTypeFormat.mmFormatMoney, True))
 									End If
 									If CDbl(laActivityData(8, 1)) = 0 AndAlso laActivityData(6, 1) = "No" Then
 										.SetText(2, 8, "")
 									Else
-										.SetText(2, 8, mcODBC.DBFormat(laActivityData(8, 1), TransTypeFormat.ngMONEY, True))
+										.SetText(2, 8, mcODBC.DBFormat(laActivityData(8, 1), TransTypeFormat.mmFormatMoney, True))
 									End If
-									.SetText(2, 9, mcODBC.DBFormat(laActivityData(9, 1), TransTypeFormat.ngMONEY, True))
-									.SetText(2, 10, mcODBC.DBFormat(laActivityData(10, 1), TransTypeFormat.ngMONEY, True))
+									.SetText(2, 9, mcODBC.DBFormat(laActivityData(9, 1), TransTypeFormat.mmFormatMoney, True))
+									.SetText(2, 10, mcODBC.DBFormat(laActivityData(10, 1), TransTypeFormat.mmFormatMoney, True))
 									' Percent rows are shown blank whenever they are zero,
 									' whatever the apply flags are.
 									If CDbl(laActivityData(11, 1)) = 0 Then
@@ -357,12 +357,12 @@ Partial Friend Class frmFinancialInfo
 									If CDbl(laActivityData(13, 1)) = 0 AndAlso laActivityData(12, 1) = "No" Then
 										.SetText(2, 13, "")
 									Else
-										.SetText(2, 13, mcODBC.DBFormat(laActivityData(13, 1), TransTypeFormat.ngMONEY, True))
+										.SetText(2, 13, mcODBC.DBFormat(laActivityData(13, 1), TransTypeFormat.mmFormatMoney, True))
 									End If
 									If CDbl(laActivityData(14, 1)) = 0 AndAlso laActivityData(12, 1) = "No" Then
 										.SetText(2, 14, "")
 									Else
-										.SetText(2, 14, mcODBC.DBFormat(laActivityData(14, 1), TransTypeFormat.ngMONEY, True))
+										.SetText(2, 14, mcODBC.DBFormat(laActivityData(14, 1), TransTypeFormat.mmFormatMoney, True))
 									End If
 									If CDbl(laActivityData(15, 1)) = 0 Then
 										.SetText(2, 15, "")
@@ -395,13 +395,13 @@ Partial Friend Class frmFinancialInfo
 
 					' Add parameters to procedure in order - order important
 					.AddParmVar("pi_created_by", mcMisc.User, TransTypeFormat.ngLName)
-					.AddParmVar("pi_person_id", msPatientPersonID, TransTypeFormat.ngText)
-					.AddParmVar("pi_payer_id", msPayerID, TransTypeFormat.ngText)
-					.AddParmVar("pi_person_payer_id", msPersonPayerID, TransTypeFormat.ngText)
-					.AddParmVar("pi_financial_info_id", msFinancialInfoID, TransTypeFormat.ngText)
+					.AddParmVar("pi_person_id", msPatientPersonID, TransTypeFormat.mmFormatText)
+					.AddParmVar("pi_payer_id", msPayerID, TransTypeFormat.mmFormatText)
+					.AddParmVar("pi_person_payer_id", msPersonPayerID, TransTypeFormat.mmFormatText)
+					.AddParmVar("pi_financial_info_id", msFinancialInfoID, TransTypeFormat.mmFormatText)
 
 					sprInfo.GetText(2, 1, lsTemp)
-					.AddParmVar("pi_spoke_with", lsTemp, TransTypeFormat.ngText)
+					.AddParmVar("pi_spoke_with", lsTemp, TransTypeFormat.mmFormatText)
 
 					sprInfo.GetText(2, 2, lsTemp)
 
@@ -416,96 +416,96 @@ Partial Friend Class frmFinancialInfo
 					If lsTemp = System.String.Empty Then
 						'Do nothing
 					Else
-						.AddParmVar("pi_lifetime_benefit_limit", lsTemp, TransTypeFormat.ngMoney)
+						.AddParmVar("pi_lifetime_benefit_limit", lsTemp, TransTypeFormat.mmFormatMoney)
 					End If
 
 					sprInfo.GetText(2, 5, lsTemp)
 					If lsTemp = System.String.Empty Then
 						lsTemp = "0.00"
 					End If
-					.AddParmVar("pi_lifetime_benefit_limit_met", lsTemp, TransTypeFormat.ngMoney)
+					.AddParmVar("pi_lifetime_benefit_limit_met", lsTemp, TransTypeFormat.mmFormatMoney)
 
 					sprInfo.GetText(2, 7, lsTemp)
 					If lsTemp = System.String.Empty Then
 						lsTemp = "0.00"
 					End If
-					.AddParmVar("pi_annual_benefit_limit", lsTemp, TransTypeFormat.ngMoney)
+					.AddParmVar("pi_annual_benefit_limit", lsTemp, TransTypeFormat.mmFormatMoney)
 
 					sprInfo.GetText(2, 8, lsTemp)
 					If lsTemp = System.String.Empty Then
 						lsTemp = "0.00"
 					End If
-					.AddParmVar("pi_annual_benefit_limit_met", lsTemp, TransTypeFormat.ngMoney)
+					.AddParmVar("pi_annual_benefit_limit_met", lsTemp, TransTypeFormat.mmFormatMoney)
 
 					sprInfo.GetText(2, 9, lsTemp)
 					If lsTemp = System.String.Empty Then
 						lsTemp = "0.00"
 					End If
-					.AddParmVar("pi_deductible_amt", lsTemp, TransTypeFormat.ngMoney)
+					.AddParmVar("pi_deductible_amt", lsTemp, TransTypeFormat.mmFormatMoney)
 
 					sprInfo.GetText(2, 10, lsTemp)
 					If lsTemp = System.String.Empty Then
 						lsTemp = "0.00"
 					End If
-					.AddParmVar("pi_deductible_amt_met", lsTemp, TransTypeFormat.ngMoney)
+					.AddParmVar("pi_deductible_amt_met", lsTemp, TransTypeFormat.mmFormatMoney)
 
 					sprInfo.GetText(2, 11, lsTemp)
 					If lsTemp = System.String.Empty Then
 						lsTemp = "0.00"
-						.AddParmVar("pi_percent_of_coverage", lsTemp, TransTypeFormat.ngInt)
+						.AddParmVar("pi_percent_of_coverage", lsTemp, TransTypeFormat.mmFormatInt)
 					Else
 						' The load path shows percentages with a trailing "%", so the last
 						' character is cut off before sending. For example "80.00%" becomes
 						' "80.00".
-						.AddParmVar("pi_percent_of_coverage", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.ngInt)
+						.AddParmVar("pi_percent_of_coverage", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.mmFormatInt)
 					End If
 
 					sprInfo.GetText(2, 13, lsTemp)
 					If lsTemp = System.String.Empty Then
 						lsTemp = "0.00"
 					End If
-					.AddParmVar("pi_annual_out_of_pocket_max", lsTemp, TransTypeFormat.ngMoney)
+					.AddParmVar("pi_annual_out_of_pocket_max", lsTemp, TransTypeFormat.mmFormatMoney)
 
 					sprInfo.GetText(2, 14, lsTemp)
 					If lsTemp = System.String.Empty Then
 						lsTemp = "0.00"
 					End If
-					.AddParmVar("pi_annual_out_of_pocket_met", lsTemp, TransTypeFormat.ngMoney)
+					.AddParmVar("pi_annual_out_of_pocket_met", lsTemp, TransTypeFormat.mmFormatMoney)
 
 					sprInfo.GetText(2, 15, lsTemp)
 					If lsTemp = System.String.Empty Then
 						lsTemp = "0.00"
-						.AddParmVar("pi_per_of_cov_aft_out_of_poc", lsTemp, TransTypeFormat.ngInt)
+						.AddParmVar("pi_per_of_cov_aft_out_of_poc", lsTemp, TransTypeFormat.mmFormatInt)
 					Else
-						.AddParmVar("pi_per_of_cov_aft_out_of_poc", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.ngInt)
+						.AddParmVar("pi_per_of_cov_aft_out_of_poc", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.mmFormatInt)
 					End If
 
 					sprInfo.GetText(2, 16, lsTemp)
-					.AddParmVar("pi_direct_pay", lsTemp, TransTypeFormat.ngYesNo)
+					.AddParmVar("pi_direct_pay", lsTemp, TransTypeFormat.mmFormatYesNo)
 
-					.AddParmVar("pi_notes", txtNotes, TransTypeFormat.ngText)
+					.AddParmVar("pi_notes", txtNotes, TransTypeFormat.mmFormatText)
 
 					' The apply flags come after notes in the procedure order, not next to their
 					' amounts.
 					sprInfo.GetText(2, 3, lsTemp)
-					.AddParmVar("pi_lifetime_benefit_limit_apply", lsTemp, TransTypeFormat.ngYesNo)
+					.AddParmVar("pi_lifetime_benefit_limit_apply", lsTemp, TransTypeFormat.mmFormatYesNo)
 
 					sprInfo.GetText(2, 6, lsTemp)
-					.AddParmVar("pi_annual_benefit_limit_apply", lsTemp, TransTypeFormat.ngYesNo)
+					.AddParmVar("pi_annual_benefit_limit_apply", lsTemp, TransTypeFormat.mmFormatYesNo)
 
 					sprInfo.GetText(2, 12, lsTemp)
-					.AddParmVar("pi_annual_out_of_pocket_max_apply", lsTemp, TransTypeFormat.ngYesNo)
+					.AddParmVar("pi_annual_out_of_pocket_max_apply", lsTemp, TransTypeFormat.mmFormatYesNo)
 
 					' The encounter ID is sent only when an encounter number is shown.
 					If txtEncounterNbr.Text = System.String.Empty Then
 						'Do nothing
 					Else
-						.AddParmVar("pi_enc_id", msEncounterID, TransTypeFormat.ngText)
+						.AddParmVar("pi_enc_id", msEncounterID, TransTypeFormat.mmFormatText)
 					End If
 
 					' Insert always marks the benefit as new. The update path sends this only
 					' together with an encounter ID.
-					.AddParmVar("pi_new_benefit", "Y", TransTypeFormat.ngText)
+					.AddParmVar("pi_new_benefit", "Y", TransTypeFormat.mmFormatText)
 
 					' The whole parameter list runs as a single call through DBExecManyTS, and its
 					' result is mapped by ProcessInsuranceError.
@@ -533,13 +533,13 @@ Partial Friend Class frmFinancialInfo
 
 							' Add parameters to procedure in order - order important
 							.AddParmVar("pi_modified_by", mcMisc.User, TransTypeFormat.ngLName)
-							.AddParmVar("pi_person_id", msPatientPersonID, TransTypeFormat.ngText)
-							.AddParmVar("pi_payer_id", msPayerID, TransTypeFormat.ngText)
-							.AddParmVar("pi_person_payer_id", msPersonPayerID, TransTypeFormat.ngText)
-							.AddParmVar("pi_financial_info_id", msFinancialInfoID, TransTypeFormat.ngText)
+							.AddParmVar("pi_person_id", msPatientPersonID, TransTypeFormat.mmFormatText)
+							.AddParmVar("pi_payer_id", msPayerID, TransTypeFormat.mmFormatText)
+							.AddParmVar("pi_person_payer_id", msPersonPayerID, TransTypeFormat.mmFormatText)
+							.AddParmVar("pi_financial_info_id", msFinancialInfoID, TransTypeFormat.mmFormatText)
 
 							sprInfo.GetText(2, 1, lsTemp)
-							.AddParmVar("pi_spoke_with", lsTemp, TransTypeFormat.ngText)
+							.AddParmVar("pi_spoke_with", lsTemp, TransTypeFormat.mmFormatText)
 
 							sprInfo.GetText(2, 2, lsTemp)
 
@@ -550,87 +550,87 @@ Partial Friend Class frmFinancialInfo
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
 							End If
-							.AddParmVar("pi_lifetime_benefit_limit", lsTemp, TransTypeFormat.ngMoney)
+							.AddParmVar("pi_lifetime_benefit_limit", lsTemp, TransTypeFormat.mmFormatMoney)
 
 							sprInfo.GetText(2, 5, lsTemp)
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
 							End If
-							.AddParmVar("pi_lifetime_benefit_limit_met", lsTemp, TransTypeFormat.ngMoney)
+							.AddParmVar("pi_lifetime_benefit_limit_met", lsTemp, TransTypeFormat.mmFormatMoney)
 
 							sprInfo.GetText(2, 7, lsTemp)
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
 							End If
-							.AddParmVar("pi_annual_benefit_limit", lsTemp, TransTypeFormat.ngMoney)
+							.AddParmVar("pi_annual_benefit_limit", lsTemp, TransTypeFormat.mmFormatMoney)
 
 							sprInfo.GetText(2, 8, lsTemp)
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
 							End If
-							.AddParmVar("pi_annual_benefit_limit_met", lsTemp, TransTypeFormat.ngMoney)
+							.AddParmVar("pi_annual_benefit_limit_met", lsTemp, TransTypeFormat.mmFormatMoney)
 
 							sprInfo.GetText(2, 9, lsTemp)
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
 							End If
-							.AddParmVar("pi_deductible_amt", lsTemp, TransTypeFormat.ngMoney)
+							.AddParmVar("pi_deductible_amt", lsTemp, TransTypeFormat.mmFormatMoney)
 
 							sprInfo.GetText(2, 10, lsTemp)
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
 							End If
-							.AddParmVar("pi_deductible_amt_met", lsTemp, TransTypeFormat.ngMoney)
+							.AddParmVar("pi_deductible_amt_met", lsTemp, TransTypeFormat.mmFormatMoney)
 
 							sprInfo.GetText(2, 11, lsTemp)
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
 								' When the cell is blank, "0.00" minus its last character is sent,
 								' so the value passed is "0.0".
-								.AddParmVar("pi_percent_of_coverage", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.ngInt)
+								.AddParmVar("pi_percent_of_coverage", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.mmFormatInt)
 							Else
-								.AddParmVar("pi_percent_of_coverage", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.ngInt)
+								.AddParmVar("pi_percent_of_coverage", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.mmFormatInt)
 							End If
 
 							sprInfo.GetText(2, 13, lsTemp)
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
 							End If
-							.AddParmVar("pi_annual_out_of_pocket_max", lsTemp, TransTypeFormat.ngMoney)
+							.AddParmVar("pi_annual_out_of_pocket_max", lsTemp, TransTypeFormat.mmFormatMoney)
 
 							sprInfo.GetText(2, 14, lsTemp)
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
 							End If
-							.AddParmVar("pi_annual_out_of_pocket_met", lsTemp, TransTypeFormat.ngMoney)
+							.AddParmVar("pi_annual_out_of_pocket_met", lsTemp, TransTypeFormat.mmFormatMoney)
 
 							sprInfo.GetText(2, 15, lsTemp)
 							If lsTemp = System.String.Empty Then
 								lsTemp = "0.00"
-								.AddParmVar("pi_per_of_cov_aft_out_of_poc", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.ngInt)
+								.AddParmVar("pi_per_of_cov_aft_out_of_poc", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.mmFormatInt)
 							Else
-								.AddParmVar("pi_per_of_cov_aft_out_of_poc", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.ngInt)
+								.AddParmVar("pi_per_of_cov_aft_out_of_poc", lsTemp.Remove(Len(lsTemp) - 1), TransTypeFormat.mmFormatInt)
 							End If
 
 							sprInfo.GetText(2, 16, lsTemp)
-							.AddParmVar("pi_direct_pay", lsTemp, TransTypeFormat.ngYesNo)
+							.AddParmVar("pi_direct_pay", lsTemp, TransTypeFormat.mmFormatYesNo)
 
-							.AddParmVar("pi_notes", txtNotes, TransTypeFormat.ngText)
+							.AddParmVar("pi_notes", txtNotes, TransTypeFormat.mmFormatText)
 
 							sprInfo.GetText(2, 3, lsTemp)
-							.AddParmVar("pi_lifetime_benefit_limit_apply", lsTemp, TransTypeFormat.ngYesNo)
+							.AddParmVar("pi_lifetime_benefit_limit_apply", lsTemp, TransTypeFormat.mmFormatYesNo)
 
 							sprInfo.GetText(2, 6, lsTemp)
-							.AddParmVar("pi_annual_benefit_limit_apply", lsTemp, TransTypeFormat.ngYesNo)
+							.AddParmVar("pi_annual_benefit_limit_apply", lsTemp, TransTypeFormat.mmFormatYesNo)
 
 							sprInfo.GetText(2, 12, lsTemp)
-							.AddParmVar("pi_annual_out_of_pocket_max_apply", lsTemp, TransTypeFormat.ngYesNo)
+							.AddParmVar("pi_annual_out_of_pocket_max_apply", lsTemp, TransTypeFormat.mmFormatYesNo)
 
 							If txtEncounterNbr.Text = System.String.Empty Then
 								'Do nothing
 							Else
-								.AddParmVar("pi_enc_id", msEncounterID, TransTypeFormat.ngText)
-								.AddParmVar("pi_new_benefit", "Y", TransTypeFormat.ngText)
+								.AddParmVar("pi_enc_id", msEncounterID, TransTypeFormat.mmFormatText)
+								.AddParmVar("pi_new_benefit", "Y", TransTypeFormat.mmFormatText)
 							End If
 
 

@@ -546,7 +546,7 @@ Partial Friend Class frmFinancialInfo
                 ' Only encounters with status 'I' are found. If there is no match, the boxes keep
                 ' their previous text.
                 .Where = "WHERE enc_status='I' and enc_id =  '" & Replace(asSQLData, "'", "''") & "'"
-                .FormatCol(2) = TransTypeFormat.tcdatetime
+                .FormatCol(2) = TransTypeFormat.MMFormatDateTime
             End With
 
             nResult = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, alData, nNoOfItem, nNoOfRows, Nothing))
@@ -576,7 +576,7 @@ Partial Friend Class frmFinancialInfo
                     .Table = "patient_encounter"
                     .Columns = "enc_nbr,billable_timestamp"
                     .Where = "WHERE enc_status='I' and enc_id = '" & Replace(asSQLData, "'", "''") & "'"
-                    .FormatCol(2) = TransTypeFormat.tcdatetime
+                    .FormatCol(2) = TransTypeFormat.MMFormatDateTime
                 End With
 
                 nResult = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, alData, nNoOfItem, nNoOfRows, Nothing))
@@ -606,7 +606,7 @@ Partial Friend Class frmFinancialInfo
             .Table = "person_payer_fin_info"
             .Columns = "new_benefit"
             .Where = "WHERE financial_info_id =  '" & Replace(Me.msFinancialInfoID, "'", "''") & "'"
-            .FormatCol(2) = TransTypeFormat.tcdatetime
+            .FormatCol(2) = TransTypeFormat.MMFormatDateTime
         End With
 
         nResult = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, alData, nNoOfItem, nNoOfRows, Nothing))
