@@ -72,7 +72,7 @@ Friend Module modScanFileProductivity
 			gayFilterSQLType(iCtr) = 1
 		Next iCtr
 
-		sSqlStmts = gcODBC.CreateTempTableConversion(sFile01TblName)
+		sSqlStmts = gcODBC.CreateTempTableConversion(sFile01TblName, Nothing)
 		sSqlStmts = sSqlStmts & "(batch_id uniqueidentifier NOT NULL, document_id uniqueidentifier NOT NULL, "
 		sSqlStmts = sSqlStmts & "page_count int, doc_number int, bch_description varchar(255) NULL, status varchar(12) NULL, "
 		sSqlStmts = sSqlStmts & "doc_create_timestamp datetime NULL, doc_create_timestamp_tz smallint NULL, doc_created_by int NULL, "

@@ -55,7 +55,7 @@ Friend Module modResourceList
         Next
 
         With gacTransTS(1)
-            .Sql = gcODBC.CreateTempTableConversion(sRes) & " (practice_id char(4) not null, resource_id uniqueidentifier not null, resource_name varchar(30) not null, resource_type char(12) null, details varchar(255) null, provider_name varchar(75) null, user_name varchar(40) null, interval int null, max_template_date char(8) null, prov_subgrouping1_desc varchar(100), prov_subgrouping2_desc varchar(100))" & gcODBC.CreateTempTableOnCommitPreserveRows
+            .Sql = gcODBC.CreateTempTableConversion(sRes, Nothing) & " (practice_id char(4) not null, resource_id uniqueidentifier not null, resource_name varchar(30) not null, resource_type char(12) null, details varchar(255) null, provider_name varchar(75) null, user_name varchar(40) null, interval int null, max_template_date char(8) null, prov_subgrouping1_desc varchar(100), prov_subgrouping2_desc varchar(100))" & gcODBC.CreateTempTableOnCommitPreserveRows
         End With
 
         With gacTransTS(2)
@@ -70,7 +70,7 @@ Friend Module modResourceList
         End With
 
         With gacTransTS(3)
-            .Sql = gcODBC.CreateTempTableConversion(sClass) & " (practice_id char(4) not null, resource_id uniqueidentifier not null, class_id uniqueidentifier not null, class_name varchar(30) not null)" & gcODBC.CreateTempTableOnCommitPreserveRows
+            .Sql = gcODBC.CreateTempTableConversion(sClass, Nothing) & " (practice_id char(4) not null, resource_id uniqueidentifier not null, class_id uniqueidentifier not null, class_name varchar(30) not null)" & gcODBC.CreateTempTableOnCommitPreserveRows
         End With
 
         With gacTransTS(4)
@@ -85,7 +85,7 @@ Friend Module modResourceList
             ' seq_nbr 0. It stays null for a resource with no such template. The table is named in
             ' full because the update has no alias.
             .Sql = "UPDATE " & sRes & " SET max_template_date = (select max(rt.week_end_date) FROM resource_templates rt WHERE " & sRes & ".resource_id = rt.resource_id and " & sRes & ".practice_id = rt.practice_id and rt.seq_nbr = 0) "
-            .Sql = gcODBC.OracleUpdateStatementConversion(.Sql)
+            .Sql = gcODBC.OracleUpdateStatementConversion(.Sql, ",")
         End With
 
 
