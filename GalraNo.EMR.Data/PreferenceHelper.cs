@@ -13,7 +13,8 @@ namespace GalraNo.EMR.Data
     {
         PAQ_VIEW_ACROSS_PRACTICES = 2401,
         XTIMAGE_DLG_PATH = 2402,
-        APPLICATION_TEMP_PATH = 2403
+        APPLICATION_TEMP_PATH = 2403,
+        DocCachePath = 2404
     }
 
     /// <summary>

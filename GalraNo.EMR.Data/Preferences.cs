@@ -7,11 +7,28 @@ namespace GalraNo.EMR.Data
     /// EMR preferences of one user: a preference (a name in a preference group, the preferences and preference_groups
     /// tables) takes the user's own value in preference_list, else the value set for all users (user_id -1), else "".
     /// </summary>
-    public class Preferences
+    public interface IPreferences
     {
-        private readonly string m_userId;
+        void LoadPreferences(string userId);
+        string Value(Preferences.PrefKey key);
+    }
+
+    public class Preferences : IPreferences
+    {
+        private string m_userId;
+
+        /// <summary>Preferences of no user yet (the all-users values) until LoadPreferences names one.</summary>
+        public Preferences()
+        {
+        }
 
         public Preferences(string userId)
+        {
+            m_userId = userId;
+        }
+
+        /// <summary>Reads the preferences of that user from now on.</summary>
+        public void LoadPreferences(string userId)
         {
             m_userId = userId;
         }
@@ -31,6 +48,17 @@ namespace GalraNo.EMR.Data
         /// <summary>The preferences that the EMR reads, by group.</summary>
         public static class Pref
         {
+            /// <summary>General preference 4: check drug-diagnosis contraindications ("1" or unset: on).</summary>
+            public static readonly PrefKey General_4 = new PrefKey("General", "4");
+            /// <summary>Patient-education preference 4: use the legacy education ("1" or unset: on).</summary>
+            public static readonly PrefKey PatientEducation_4 = new PrefKey("PatientEducation", "4");
+
+            public static class ePrescribing
+            {
+                public static readonly PrefKey erx_validate_with_api = new PrefKey("ePrescribing", "erx_validate_with_api");
+                public static readonly PrefKey internal_pharmacy = new PrefKey("ePrescribing", "internal_pharmacy");
+            }
+
             public static class PatientEducation
             {
                 public static readonly PrefKey AllowWithoutLicense = new PrefKey("PatientEducation", "AllowWithoutLicense");

@@ -14,5 +14,18 @@ namespace GalraNo.EMR.Data
         public string City { get; set; }
         public string State { get; set; }
         public string Zip { get; set; }
+        public string AddressLine2 { get; set; }
+        public string Phone { get; set; }
+        public string EmailAddress { get; set; }
+        public string DeaNbr { get; set; }
+        public string StateLicenseNumber { get; set; }
+        public string FirstName { get; set; }
+        public string LastName { get; set; }
+        public string MiddleName { get; set; }
+        /// <summary>"First Middle Last".</summary>
+        public string FullName
+        {
+            get { return string.Join(" ", new[] { FirstName, MiddleName, LastName }).Replace("  ", " ").Trim(); }
+        }
     }
 }

@@ -31,6 +31,8 @@ namespace GalraNo.EMR.Security
         public const int IDDMR_IMAGE = 105;
         public const int IDDMR_PATIENT_REPORTS = 106;
         public const int IDDMR_HIEDOCUMENTS = 107;
+        public const int IDDMR_PROBLIST = 108;
+        public const int IDDMR_MEDICATION = 109;
 
         /// <summary>The signed-in user's token.</summary>
         public static IUserAccessToken Instance { get; set; }

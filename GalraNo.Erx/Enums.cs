@@ -30,7 +30,8 @@ namespace GalraNo.Erx
     {
         Unknown, xml, newrx010, newrx011, newrx030, refill030, approved003, denied003, approvecb,
         Schema005, Schema008, Script2013_01, Script2014_01, v1_0, V10, Version10_6,
-        RxKit, RxReceiver, Communicationv5_6
+        RxKit, RxReceiver, Communicationv5_6,
+        Med, RouteLarge
     }
 }
 
@@ -41,7 +42,8 @@ namespace GalraNo.Erx.Data
     {
         Unknown, SPI, NPI, DEA, DEANumber, DEAProviderIdentificationNumber, StateLicense, NCPDP, NCPDPID,
         SureScriptsENAID, ClinicID, LanteToID, PatientID, PatientIdentificationNumber, ExternalPatientCode,
-        DLN, MA, MB, SubscriberSSN, BIN, PlanID, GroupID, CardHolder, PBMMemberID
+        DLN, MA, MB, SubscriberSSN, BIN, PlanID, GroupID, CardHolder, PBMMemberID,
+        DoctorDB, PharmacyId, MedicareUnspecified, SSN, MedicalRecordNumber, StateIssuedCertificationNumber
     }
 
     /// <summary>The answer to a refill request.</summary>
@@ -51,11 +53,34 @@ namespace GalraNo.Erx.Data
     public enum enumERxMailType { Unknown, SPI, NcpDpId, SS, Dispenser, ClearingHouse, PharmacyRobot, FD, LanteTo }
 
     /// <summary>The refill qualifier of a medication.</summary>
-    public enum enumSureScriptRefillType { R, PRN, RefillGranted, RenewWithChange, Resupply }
+    public enum enumSureScriptRefillType { R, PRN, RefillGranted, RenewWithChange, Resupply, PrescribedNumberOfRefills }
+
+    /// <summary>Qualifier of a phone number in a SCRIPT message.</summary>
+    public enum enumSureScriptsCNType
+    {
+        Telephone, Fax, Pager, Home, Work, Primary, Secondary, HomePhone, BusinessPhone, BusinessFax, WorkPhone,
+        PrimaryPhone, NightPhone, ElectronicMail, TEDynamicCommunicationChannel
+    }
+
+    /// <summary>Qualifier of an e-mail address in a SCRIPT message.</summary>
+    public enum enumSureScriptsEMType { DR }
+
+    /// <summary>A patient's gender as a SCRIPT message states it.</summary>
+    public enum enumSureScriptsGender { Unknown, Male, Female, Unspecified }
+
+    /// <summary>Type of a prescribed medication (N: new).</summary>
+    public enum enumSureScriptsMedType { N }
+
+    /// <summary>A phone number (or address) and its qualifier.</summary>
+    public class ContactNumber
+    {
+        public string Number { get; set; }
+        public enumSureScriptsCNType Type { get; set; }
+    }
 }
 
 namespace GalraNo.Erx.Enrollment
 {
     /// <summary>The kind of a row in the message history.</summary>
-    public enum enumEnrollmentType { None, Message, DoctorRegistration, Enrollment, EnrollmentPortal, ErxEpcs, MailOrder, RETAIL, RX }
+    public enum enumEnrollmentType { None, Message, DoctorRegistration, Enrollment, EnrollmentPortal, ErxEpcs, MailOrder, RETAIL, RX, Enrollee }
 }

@@ -14,6 +14,9 @@ namespace GalraNo.Erx
 {
     public static class Utility
     {
+        /// <summary>The schema new retail prescriptions are written in (10.6).</summary>
+        public const enumMessageSchema CURRENT_SCHEMA_RETAIL_ROUTING = enumMessageSchema.Version10_6;
+
         static readonly Dictionary<string, enumMessageSchema> Versions = new Dictionary<string, enumMessageSchema>
         {
             { "010", enumMessageSchema.newrx010 }, { "011", enumMessageSchema.newrx011 }, { "030", enumMessageSchema.newrx030 },
@@ -85,6 +88,20 @@ namespace GalraNo.Erx
         public static string ToSSGuid(Guid id)
         {
             return id.ToString("N").ToUpper(CultureInfo.InvariantCulture);
+        }
+
+        /// <summary>An id in the undashed form; text that is no GUID as it is.</summary>
+        public static string ToSSGuid(string id)
+        {
+            Guid g;
+            if (Guid.TryParse((id ?? string.Empty).Trim(), out g)) return ToSSGuid(g);
+            return id ?? string.Empty;
+        }
+
+        /// <summary>A new message id in the dashed form.</summary>
+        public static string NewSSGuidD()
+        {
+            return Guid.NewGuid().ToString("D").ToUpper(CultureInfo.InvariantCulture);
         }
 
         public static bool IsGuid(string text, ref Guid value)

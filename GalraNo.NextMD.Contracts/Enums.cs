@@ -106,7 +106,10 @@ namespace GalraNo.GaldaRel.Contracts
         // Set by processors that poll on their own schedule; the scheduler reads them as Hours.
         PollingIntervalNone,
         Immediate,
-        DailyAfterFixedTime
+        DailyAfterFixedTime,
+        // The units under the names the server-side processors give them.
+        PollingMinutes = Minutes,
+        PollingDays = Days
     }
 
     /// <summary>Where a queue processor may run.</summary>

@@ -224,6 +224,11 @@ namespace GalraNo.NextMD.Core
             }
         }
 
+        public static void DecompressByteArrayToFile(byte[] data, string fileName)
+        {
+            File.WriteAllBytes(fileName, DecompressByteArray(data));
+        }
+
         public static string DecompressToString(byte[] data)
         {
             return ConvertByteArrayToString(DecompressByteArray(data));

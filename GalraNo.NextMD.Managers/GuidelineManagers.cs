@@ -1,7 +1,9 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.Net.Mail;
 using System.Security;
+using System.Text;
 using GalraNo.Data;
 using GalraNo.GaldaRel.Contracts;
 using GalraNo.NextMD.Data;
@@ -25,14 +27,76 @@ namespace GalraNo.GaldaRel.Managers
         int ProcessPendingAppointments(int maxRecords, bool practiceFilter, bool providerFilter);
     }
 
+    public interface IGuidelineStatisticsForClinicalGuidelines
+    {
+        /// <summary>The mail server the statistics are sent through when none is given.</summary>
+        string SMTPServer { get; set; }
+
+        /// <summary>Mails the counts of the guideline requests of the last days, per practice and status.</summary>
+        void GenerateCDSCStatisticsServer(int maxRecords, int reportHistoryLength, string emailServer, string fromAddress, string toAddress);
+    }
+
     public interface ICDSCGuidelineManager
     {
         /// <summary>Gives each request waiting for its CCD the document; answers how many.</summary>
         int ProcessPendingGuidelineRequests(int maxRecords);
+
+        /// <summary>At most maxRecords requests of a status, oldest first.</summary>
+        GuidelineRequest[] GetGuidelineRequests(int maxRecords, GuidelineRequestStatus status);
+
+        /// <summary>Takes a request that has its CCD off the guideline service's queue: it is complete.</summary>
+        void ProcessPendingCDSCRequest(GuidelineRequest request);
     }
 
-    public class GuidelineAppointmentManager : PortalManagerBase, IGuidelineAppointmentManager
+    /// <summary>A guideline request of an appointment (table guideline_requests).</summary>
+    [Serializable]
+    public class GuidelineRequest
     {
+        public string RequestId { get; set; }
+
+        public string AppointmentId { get; set; }
+
+        public string NxPracticeId { get; set; }
+
+        public string ResourceId { get; set; }
+
+        public string AppointmentDate { get; set; }
+
+        public GuidelineRequestStatus Status { get; set; }
+
+        public string CcdXml { get; set; }
+    }
+
+    public class GuidelineAppointmentManager : PortalManagerBase, IGuidelineAppointmentManager, IGuidelineStatisticsForClinicalGuidelines
+    {
+        public string SMTPServer { get; set; }
+
+        /// <summary>At most maxRecords rows (practice, status, count) of the requests made in the last reportHistoryLength days.</summary>
+        public void GenerateCDSCStatisticsServer(int maxRecords, int reportHistoryLength, string emailServer, string fromAddress, string toAddress)
+        {
+            StringBuilder body = new StringBuilder("<table><tr><th>Practice</th><th>Status</th><th>Requests</th></tr>");
+            int rows = 0;
+            using (ClientDatabaseConnection cdb = Connect())
+            using (IDataReader reader = cdb.Query("SELECT nx_practice_id, status, COUNT(*) FROM guideline_requests WHERE create_timestamp >= @since " +
+                "GROUP BY nx_practice_id, status ORDER BY nx_practice_id, status", CommandBehavior.Default,
+                new SmartParam("@since", DateTime.Now.Date.AddDays(-reportHistoryLength))))
+            {
+                while ((maxRecords <= 0 || rows < maxRecords) && reader.Read())
+                {
+                    body.Append("<tr><td>" + SecurityElement.Escape(reader.GetValue(0).ToString()) + "</td><td>" +
+                        (GuidelineRequestStatus)Convert.ToInt32(reader.GetValue(1)) + "</td><td>" + reader.GetValue(2) + "</td></tr>");
+                    rows++;
+                }
+            }
+            body.Append("</table>");
+
+            using (MailMessage mail = new MailMessage(fromAddress, toAddress, "Clinical guideline statistics: " + Environment.MachineName, body.ToString()))
+            {
+                mail.IsBodyHtml = true;
+                new SmtpClient(string.IsNullOrEmpty(emailServer) ? SMTPServer : emailServer).Send(mail);
+            }
+        }
+
         public GuidelineAppointmentManager(ISession session, IConfigurationProvider configProvider, ISessionProvider sessionProvider)
             : base(session, configProvider, sessionProvider)
         { }
@@ -91,6 +155,39 @@ namespace GalraNo.GaldaRel.Managers
                         new SmartParam("@modify_timestamp", DateTime.Now), new SmartParam("@request_id", r[0]));
             }
             return requests.Count;
+        }
+
+        public GuidelineRequest[] GetGuidelineRequests(int maxRecords, GuidelineRequestStatus status)
+        {
+            List<GuidelineRequest> requests = new List<GuidelineRequest>();
+            using (ClientDatabaseConnection cdb = Connect())
+            using (IDataReader reader = cdb.Query("SELECT request_id, appt_id, nx_practice_id, resource_id, appt_date, status, ccd_xml FROM guideline_requests " +
+                "WHERE status = @status ORDER BY create_timestamp", CommandBehavior.Default, new SmartParam("@status", (int)status)))
+            {
+                while ((maxRecords <= 0 || requests.Count < maxRecords) && reader.Read())
+                    requests.Add(new GuidelineRequest
+                    {
+                        RequestId = reader.GetValue(0).ToString(),
+                        AppointmentId = reader.GetValue(1).ToString(),
+                        NxPracticeId = Convert.ToString(reader.GetValue(2)),
+                        ResourceId = Convert.ToString(reader.GetValue(3)),
+                        AppointmentDate = Convert.ToString(reader.GetValue(4)),
+                        Status = (GuidelineRequestStatus)Convert.ToInt32(reader.GetValue(5)),
+                        CcdXml = Convert.ToString(reader.GetValue(6))
+                    });
+            }
+            return requests.ToArray();
+        }
+
+        public void ProcessPendingCDSCRequest(GuidelineRequest request)
+        {
+            if (string.IsNullOrEmpty(request.CcdXml))
+                throw new Exception("Guideline request " + request.RequestId + " has no CCD");
+            using (ClientDatabaseConnection cdb = Connect())
+                cdb.ExecuteNonQuery("UPDATE guideline_requests SET status = @status, modify_timestamp = @modify_timestamp WHERE request_id = @request_id",
+                    new SmartParam("@status", (int)GuidelineRequestStatus.Complete), new SmartParam("@modify_timestamp", DateTime.Now),
+                    new SmartParam("@request_id", request.RequestId));
+            request.Status = GuidelineRequestStatus.Complete;
         }
 
         /// <summary>The CCD (an HL7 CDA document) of the appointment the request is for.</summary>

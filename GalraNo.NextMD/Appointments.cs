@@ -128,14 +128,19 @@ namespace GalraNo.GaldaRel.Contracts
     public class BaseLocation
     {
         [DataMember]
+        [GalraNo.GaldaRel.Attributes.MaxLength(255)]
         public string AddressLine1 { get; set; }
         [DataMember]
+        [GalraNo.GaldaRel.Attributes.MaxLength(255)]
         public string AddressLine2 { get; set; }
         [DataMember]
+        [GalraNo.GaldaRel.Attributes.MaxLength(100)]
         public string City { get; set; }
         [DataMember]
+        [GalraNo.GaldaRel.Attributes.MaxLength(40)]
         public string State { get; set; }
         [DataMember]
+        [GalraNo.GaldaRel.Attributes.MaxLength(20)]
         public string Zip { get; set; }
     }
 }

@@ -155,4 +155,36 @@ namespace GalraNo.NextMD
                 new SmartParam("@app_name", appName), new SmartParam("@instance_name", instanceName));
         }
     }
+
+    /// <summary>
+    /// The options of an application instance whose key begins with a prefix (table
+    /// configuration_options), by key; an empty prefix takes them all.
+    /// </summary>
+    [Serializable]
+    public class ConfigurationOptionDictionary : Dictionary<string, ConfigurationOption>
+    {
+        public ConfigurationOptionDictionary()
+        { }
+
+        public ConfigurationOptionDictionary(ClientDatabaseConnection cdb, string appName, string instanceName, string keyPrefix)
+        {
+            foreach (ConfigurationOption option in new NGWebArrayList<ConfigurationOption>(cdb,
+                "SELECT app_name, instance_name, key_name, option_value FROM configuration_options WHERE app_name = @app_name AND instance_name = @instance_name AND key_name LIKE @key_prefix ORDER BY key_name",
+                new SmartParam("@app_name", appName ?? string.Empty),
+                new SmartParam("@instance_name", instanceName ?? string.Empty),
+                new SmartParam("@key_prefix", (keyPrefix ?? string.Empty) + "%")))
+            {
+                this[option.Name] = option;
+            }
+        }
+
+        /// <summary>Saves every option for the user; false where one failed.</summary>
+        public bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            bool ok = true;
+            foreach (ConfigurationOption option in Values)
+                ok &= option.Save(cdb, currentUser);
+            return ok;
+        }
+    }
 }

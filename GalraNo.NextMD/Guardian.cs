@@ -35,6 +35,18 @@ namespace GalraNo.GaldaRel.Guardian
 
         public string Phone { get; set; }
 
+        /// <summary>The person's postal addresses, where the caller filled them.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public NGWebPersonAddressCollection Addresses { get; set; }
+
+        /// <summary>The person's phone numbers, where the caller filled them.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public NGWebPhoneNumberCollection PhoneNumbers { get; set; }
+
+        /// <summary>The person's e-mail addresses, where the caller filled them.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public NGWebEmailAddressCollection EmailAddresses { get; set; }
+
         public string FullName
         {
             get { return (FirstName + " " + (string.IsNullOrEmpty(MiddleInitial) ? "" : MiddleInitial + " ") + LastName).Trim(); }
@@ -179,6 +191,12 @@ namespace GalraNo.GaldaRel.Guardian
 
         public string PersonID { get; set; }
 
+        /// <summary>Clears the account's lock.</summary>
+        public void UnlockAccount(ClientDatabaseConnection cdb)
+        {
+            cdb.ExecuteNonQuery("UPDATE nx_account SET locked_ind = 'N', lock_timestamp = NULL WHERE row_id = @row_id", new SmartParam("@row_id", Id));
+        }
+
         protected override bool SetValue(int index, ref IDataReader reader)
         {
             string val = Convert.ToString(ExtractField(reader, index));
@@ -193,7 +211,7 @@ namespace GalraNo.GaldaRel.Guardian
 
     /// <summary>The accounts of a user name (any case), of an id, or of a person.</summary>
     [Serializable]
-    public class NGWebAccountCollection : NGWebArrayList<NGWebAccount>
+    public class NGWebAccountCollection : NGWebArrayList<NGWebAccount>, IDisposable
     {
         private const string SQL_BASE = "SELECT * FROM nx_account WHERE (delete_ind = 'N' OR delete_ind IS NULL) AND ";
 
@@ -211,6 +229,17 @@ namespace GalraNo.GaldaRel.Guardian
         public NGWebAccountCollection(ClientDatabaseConnection cdb, NGWebPerson person)
             : base(cdb, SQL_BASE + "person_id = @person_id", new SmartParam("@person_id", person.Id))
         { }
+
+        /// <summary>The accounts locked (or not) for at least the minutes given.</summary>
+        public NGWebAccountCollection(ClientDatabaseConnection cdb, bool locked, int minutes)
+            : base(cdb, SQL_BASE + "locked_ind = @locked_ind AND lock_timestamp <= @locked_before ORDER BY lock_timestamp",
+                new SmartParam("@locked_ind", locked ? "Y" : "N"), new SmartParam("@locked_before", DateTime.Now.AddMinutes(-minutes)))
+        { }
+
+        public void Dispose()
+        {
+            Clear();
+        }
     }
 }
 

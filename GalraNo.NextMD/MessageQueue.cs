@@ -43,7 +43,7 @@ namespace GalraNo.GaldaRel.Contracts
     /// </summary>
     [Serializable]
     [XmlInclude(typeof(GalraNo.GaldaRel.Appointments.EPMAppointment))]
-    public class QueuedMessage : iQueuedMessage
+    public class QueuedMessage : GalraNo.GaldaRel.NGWebObject, iQueuedMessage
     {
         public QueuedMessage()
         {
@@ -56,12 +56,8 @@ namespace GalraNo.GaldaRel.Contracts
             Site = new GaldaRelSiteInfo();
         }
 
-        public string Id { get; set; }
-
         /// <summary>The message type code the handlers are registered for.</summary>
         public string Type { get; set; }
-
-        public string Name { get; set; }
 
         public string MessageTypeGUID { get; set; }
 
@@ -74,6 +70,10 @@ namespace GalraNo.GaldaRel.Contracts
         public QueuedMessageAttachment[] Attachments { get; set; }
 
         public int ProcessAttempts { get; set; }
+
+        /// <summary>The processing attempts under the name the server's import queues give them.</summary>
+        [XmlIgnore]
+        public int SendAttempts { get { return ProcessAttempts; } set { ProcessAttempts = value; } }
 
         /// <summary>The outcome a client reports for the message once it has processed it.</summary>
         public string ErrorMessage { get; set; }

@@ -71,6 +71,10 @@ namespace GalraNo.GaldaRel
 
         public string LastErrorMessage { get; set; }
 
+        /// <summary>The user's patient-list restriction of the item's patient, where the screens looked it up.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public string RestrictionIndicator { get; set; }
+
         /// <summary>The delete flag (DeleteInd "Y") as a bool.</summary>
         [System.Xml.Serialization.XmlIgnore]
         public bool IsDeleted
@@ -229,6 +233,12 @@ namespace GalraNo.GaldaRel
             }
         }
 
+        /// <summary>What keeps the object from being saved; an object with no rules answers none.</summary>
+        public virtual GalraNo.GaldaRel.Core.ValidationErrorsCollection Validate()
+        {
+            return new GalraNo.GaldaRel.Core.ValidationErrorsCollection();
+        }
+
         /// <summary>Sends the object on to the portal; objects that have nothing to send answer true.</summary>
         public virtual bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
@@ -283,6 +293,12 @@ namespace GalraNo.GaldaRel
                 while (reader.Read())
                     Add((T)ci.Invoke(new object[] { reader }));
             }
+        }
+
+        /// <summary>Orders the objects by name, case ignored.</summary>
+        public void SortByName()
+        {
+            Sort((a, b) => string.Compare(a.Name, b.Name, StringComparison.OrdinalIgnoreCase));
         }
 
         /// <summary>How many of the objects the user picked.</summary>

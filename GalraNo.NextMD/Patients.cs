@@ -11,7 +11,7 @@ namespace GalraNo.NextMD.Practice
 {
     /// <summary>A person of the practice management database (table person) as the portal enrolls it.</summary>
     [Serializable]
-    public class NextMDPatient
+    public class NextMDPatient : GalraNo.GaldaRel.NGWebObject
     {
         internal const string Columns = "person_id, person_nbr, first_name, last_name, date_of_birth, enterprise_id, practice_id";
 
@@ -111,6 +111,22 @@ namespace GalraNo.NextMD.Practice
                 new SmartParam("@dob", DateOfBirth ?? string.Empty),
                 new SmartParam("@phone", phone ?? string.Empty),
                 new SmartParam("@sex", string.IsNullOrEmpty(sex) ? string.Empty : sex.Substring(0, 1).ToUpper()));
+        }
+    }
+
+    /// <summary>Patients picked or found for the portal screens.</summary>
+    [Serializable]
+    public class NextMDPatientCollection : List<NextMDPatient>
+    {
+        public NextMDPatientCollection()
+        { }
+
+        /// <summary>The person of that id (table person); empty where there is none.</summary>
+        public NextMDPatientCollection(ClientDatabaseConnection cdb, string personId)
+        {
+            NextMDPatient patient = new NextMDPatient();
+            if (patient.Read(cdb, "SELECT " + NextMDPatient.Columns + " FROM person WHERE person_id = @person_id", new SmartParam("@person_id", personId ?? string.Empty)))
+                Add(patient);
         }
     }
 }

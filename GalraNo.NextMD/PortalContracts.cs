@@ -87,9 +87,41 @@ namespace GalraNo.GaldaRel.Core
         public bool IsGroup { get; set; }
     }
 
-    /// <summary>The messages of a failed validation, shown to the user.</summary>
-    public class ValidationErrorsCollection : List<string>
-    { }
+    /// <summary>One fault a validation found: the object and member at fault and the message shown.</summary>
+    [Serializable]
+    public class ValidationError
+    {
+        public ValidationError()
+        { }
+
+        public ValidationError(object source, string memberName, string message)
+        {
+            Source = source;
+            MemberName = memberName;
+            Message = message;
+        }
+
+        public object Source { get; set; }
+
+        public string MemberName { get; set; }
+
+        public string Message { get; set; }
+
+        public override string ToString()
+        {
+            return Message;
+        }
+    }
+
+    /// <summary>The faults of a failed validation, shown to the user.</summary>
+    public class ValidationErrorsCollection : List<ValidationError>
+    {
+        /// <summary>A fault known by its message only.</summary>
+        public void Add(string message)
+        {
+            Add(new ValidationError(null, string.Empty, message));
+        }
+    }
 }
 
 namespace GalraNo.GaldaRel
@@ -135,6 +167,58 @@ namespace GalraNo.GaldaRel
         public string CurrentPracticeEmrId { get; set; }
 
         public string CurrentEnterpriseEmrId { get; set; }
+
+        /// <summary>The host program the screens run in.</summary>
+        public enum ApplicationType
+        {
+            Unknown, EPM, EMR, ICS, FileMaint, NGEMR, NGPM, DeliverToDAL, GalraNoConnect, GalraNoMD_CLR21
+        }
+
+        /// <summary>Which patients' items a user is kept from (the list type of the user's patient list).</summary>
+        public enum UserRestrictionType
+        {
+            NonRestricted, IncludedAll, ExcludededAll, IncludedEmergency, ExcludedEmergency, BlockedAppt
+        }
+
+        public ApplicationType HostApplicationType { get; set; }
+
+        /// <summary>The EMR user signed in.</summary>
+        public GalraNo.GaldaRel.Practice.EmrUser CurrentUser { get; set; }
+
+        public string CurrentEmrProviderId { get; set; }
+
+        public string CurrentEmrLocationId { get; set; }
+
+        public GalraNo.GaldaRel.Practice.GaldaRelLocation CurrentLocation { get; set; }
+
+        public GalraNo.GaldaRel.Practice.GaldaRelProvider CurrentProvider { get; set; }
+
+        public bool GenerateReadReceipt { get; set; }
+
+        public string EmrImagesDirectory { get; set; }
+
+        /// <summary>The patient whose enrollment was looked up last.</summary>
+        public string LastEnrollmentCheckPatientId { get; set; }
+
+        /// <summary>Set where the user's patient list restricts which items the user may open.</summary>
+        public bool ApplyItemsRestrictionFlag { get; set; }
+
+        public UserRestrictionType CurrentUserRestrictionType { get; set; }
+
+        public int CurrentUserRestrictedCount { get; set; }
+
+        /// <summary>
+        /// True where the user's patient list restrictions apply and the item carries a restriction
+        /// indicator (restricted_ind of the user's patient list, "E" on a message marked restricted)
+        /// other than "N".
+        /// </summary>
+        public bool IsRestrictedItem(NGWebObject item)
+        {
+            if (!ApplyItemsRestrictionFlag || item == null)
+                return false;
+            string indicator = (item.RestrictionIndicator ?? string.Empty).Trim().ToUpper();
+            return indicator.Length > 0 && indicator != "N";
+        }
     }
 }
 
@@ -148,7 +232,23 @@ namespace GalraNo.GaldaRel.Contracts
 
     public enum GaldaRelAppointmentRequestType { None, NonRealTime, Realtime }
 
-    public enum MessageCategories { None, Appointment, ApptCancellation, PatientInitiatedEnrollment, OnlineMessage }
+    /// <summary>
+    /// The kinds of message a practice routes (stored as the number); myQueue, Inbox and Group are the
+    /// lists of the EMR work-flow grid. The screens name some kinds under more than one name; those
+    /// names stand for the same value.
+    /// </summary>
+    public enum MessageCategories
+    {
+        None, Appointment, ApptCancellation, PatientInitiatedEnrollment, OnlineMessage,
+        MedicationRenewal, OnlineFormSet, Forms, MedicalRecords, InstantMedicalHistory, Email, CHS, RX, Templates,
+        myQueue, Inbox, Group,
+        AppointmentRequest = Appointment,
+        Appointments = Appointment,
+        MedRenewal = MedicationRenewal,
+        MedRenewals = MedicationRenewal,
+        MedicationRenewals = MedicationRenewal,
+        Refill = MedicationRenewal
+    }
 
     public enum NGPreferenceTypes { None, AppointmentRequest }
 
@@ -687,16 +787,6 @@ namespace GalraNo.GaldaRel.Documents
         public PatientEducation(IDataReader reader) : base(reader) { }
     }
 
-    /// <summary>A visit of a patient.</summary>
-    [Serializable]
-    public class PatientEncounter : NGWebRowObject
-    {
-        public PatientEncounter() { }
-        public PatientEncounter(IDataReader reader) : base(reader) { }
-        public string PersonId { get; set; }
-        public string PracticeId { get; set; }
-        public DateTime EncounterDateTime { get; set; }
-    }
 
     /// <summary>The rows of one of the chart tables for a patient at a practice.</summary>
     [Serializable]
@@ -763,5 +853,21 @@ namespace GalraNo.GaldaRel.Documents
                 sb.Append(a.ReadWhen.ToString("MM/dd/yyyy hh:mm tt")).Append(" ").Append(a.ReadbyName ?? a.ReadbyId).Append("<br />");
             return sb.ToString();
         }
+    }
+}
+
+namespace GalraNo.GaldaRel.Practice
+{
+    using GalraNo.GaldaRel.Core;
+
+    /// <summary>A visit of a patient (the screens and 055 name it under GalraNo.GaldaRel.Practice).</summary>
+    [Serializable]
+    public class PatientEncounter : NGWebRowObject
+    {
+        public PatientEncounter() { }
+        public PatientEncounter(IDataReader reader) : base(reader) { }
+        public string PersonId { get; set; }
+        public string PracticeId { get; set; }
+        public DateTime EncounterDateTime { get; set; }
     }
 }

@@ -387,5 +387,35 @@ namespace GalraNo.GaldaRel.Messages
             string condition = GaldaRelMessageBase.TypeCondition(messageTypes, parms);
             AddRange(GaldaRelMessageBase.Load<GaldaRelImportMessage>(cdb, "I", condition, maxRecords, parms.ToArray()));
         }
+
+        /// <summary>
+        /// As above, oldest first or newest first, and of the comma-separated types of processMessages only where
+        /// some are given.
+        /// </summary>
+        public GaldaRelImportMessageCollection(ClientDatabaseConnection cdb, int maxRecords, string[] messageTypes, bool ascending, string processMessages)
+        {
+            List<SmartParam> parms = new List<SmartParam>();
+            string condition = GaldaRelMessageBase.TypeCondition(messageTypes, parms);
+            if (!string.IsNullOrEmpty(processMessages))
+            {
+                List<SmartParam> only = new List<SmartParam>();
+                List<string> types = new List<string>();
+                foreach (string t in processMessages.Split(','))
+                    if (t.Trim().Length > 0)
+                        types.Add(t.Trim());
+                string onlyCondition = GaldaRelMessageBase.TypeCondition(types.ToArray(), only).Replace("@type", "@only");
+                foreach (SmartParam p in only)
+                    parms.Add(new SmartParam(p.Name.Replace("@type", "@only"), p.Value));
+                condition = string.IsNullOrEmpty(condition) ? onlyCondition : condition + " AND " + onlyCondition;
+            }
+            List<GaldaRelImportMessage> rows = GaldaRelMessageBase.Load<GaldaRelImportMessage>(cdb, "I", condition, ascending ? maxRecords : 0, parms.ToArray());
+            if (!ascending)
+            {
+                rows.Reverse();
+                if (maxRecords > 0 && rows.Count > maxRecords)
+                    rows.RemoveRange(maxRecords, rows.Count - maxRecords);
+            }
+            AddRange(rows);
+        }
     }
 }

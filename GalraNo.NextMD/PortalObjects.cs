@@ -71,6 +71,12 @@ namespace GalraNo.GaldaRel.Practice
         }
     }
 
+    /// <summary>The notes of an object, oldest first: the thread the screens show and add comments to.</summary>
+    [Serializable]
+    public class GaldaRelObjectNoteCollection : NGWebArrayList<GaldaRelObjectNote>
+    {
+    }
+
     /// <summary>A request to enrol made by a patient on the portal (table nx_enroll_request), sent to the site as SELF_ENRL.</summary>
     [Serializable]
     public class GaldaRelPatientDrivenEnrollRequest : NGWebObject
@@ -282,6 +288,23 @@ namespace GalraNo.GaldaRel.Appointments
 
         public GalraNo.GaldaRel.Contracts.Location LocationData { get; set; }
 
+        /// <summary>The practice (NxPracticeId) and patient (PersonId) under the names the reminder job gives them.</summary>
+        [XmlIgnore]
+        public string NXPracticeId { get { return NxPracticeId; } set { NxPracticeId = value; } }
+
+        [XmlIgnore]
+        public string NXPatientId { get { return PersonId; } set { PersonId = value; } }
+
+        public string NXLocationId { get; set; }
+
+        public string ProviderId { get; set; }
+
+        /// <summary>Marks the appointment's reminder as sent.</summary>
+        public void UpdateNotificationSentFlags(ClientDatabaseConnection cdb)
+        {
+            cdb.ExecuteNonQuery("UPDATE nx_appointment SET notification_sent_ind = 'Y' WHERE row_id = @row_id", new SmartParam("@row_id", AppointmentId));
+        }
+
         public enum SortField { Appt_Date, Patient_FullName, Pactice_Name }
 
         /// <summary>Orders appointments by the field, ascending or descending.</summary>
@@ -395,6 +418,64 @@ namespace GalraNo.GaldaRel.Communications
 
         public string Body { get; set; }
 
+        public bool IsRead { get; set; }
+
+        /// <summary>Whether the recipient has been told of the mail while it was unread.</summary>
+        public bool UnreadNotificationSent { get; set; }
+
+        /// <summary>A new mail to the same person and practice telling of this unread one.</summary>
+        public GaldaRelCommunication ComposeUnreadNotification()
+        {
+            GaldaRelCommunication notice = new GaldaRelCommunication();
+            notice.NxPracticeId = NxPracticeId;
+            notice.PersonId = PersonId;
+            notice.Subject = "Unread message: " + Subject;
+            notice.Body = "You have an unread message \"" + Subject + "\" on the portal.";
+            notice.UnreadNotificationSent = true;
+            return notice;
+        }
+
+        /// <summary>Saves the mail into the recipient's box; an exception where it can't be saved.</summary>
+        public void Send(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            if (!Save(cdb, currentUser))
+                throw new Exception(LastErrorMessage);
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_communication WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_communication (row_id, nx_practice_id, person_id, subject, body, read_ind, unread_notification_sent_ind) " +
+                "VALUES (@Id, @nx_practice_id, @person_id, @subject, @body, @read_ind, @unread_notification_sent_ind)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_communication SET nx_practice_id = @nx_practice_id, person_id = @person_id, subject = @subject, body = @body, " +
+                "read_ind = @read_ind, unread_notification_sent_ind = @unread_notification_sent_ind WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLInsertValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLInsertValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId));
+            parms.Add(new SmartParam("@person_id", PersonId));
+            parms.Add(new SmartParam("@subject", Subject));
+            parms.Add(new SmartParam("@body", Body));
+            parms.Add(new SmartParam("@read_ind", IsRead ? "Y" : "N"));
+            parms.Add(new SmartParam("@unread_notification_sent_ind", UnreadNotificationSent ? "Y" : "N"));
+            return parms.ToArray();
+        }
+
+        protected override SmartParam[] SQLUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return SQLInsertValues(cdb, currentUser);
+        }
+
         protected override bool SetValue(int index, ref IDataReader reader)
         {
             string val = Convert.ToString(ExtractField(reader, index));
@@ -404,6 +485,8 @@ namespace GalraNo.GaldaRel.Communications
                 case "PERSON_ID": PersonId = val; return true;
                 case "SUBJECT": Subject = val; return true;
                 case "BODY": Body = val; return true;
+                case "READ_IND": IsRead = val == "Y"; return true;
+                case "UNREAD_NOTIFICATION_SENT_IND": UnreadNotificationSent = val == "Y"; return true;
                 default: return base.SetValue(index, ref reader);
             }
         }

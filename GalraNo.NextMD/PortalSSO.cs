@@ -181,6 +181,23 @@ namespace GalraNo.GaldaRel.Practice
         public string PracticeName { get; set; }
 
         public GaldaRelPatientPracticeCollection PatientPractices { get; set; }
+
+        /// <summary>The patient's id is the person's.</summary>
+        public override string Id
+        {
+            get { return PersonId; }
+            set { PersonId = value; }
+        }
+
+        public string Email { get; set; }
+
+        /// <summary>Locks or unlocks the patient's portal profile (table profile).</summary>
+        public void SetAccountLockStatus(ClientDatabaseConnection cdb, bool locked)
+        {
+            cdb.ExecuteNonQuery("UPDATE profile SET account_locked_ind = @account_locked_ind, lock_timestamp = @lock_timestamp WHERE person_id = @person_id",
+                new SmartParam("@account_locked_ind", locked ? "Y" : "N"), new SmartParam("@lock_timestamp", locked ? (object)DateTime.Now : DBNull.Value),
+                new SmartParam("@person_id", PersonId));
+        }
     }
 
     /// <summary>The persons of single sign-on practices that are not yet enrolled on the portal.</summary>
@@ -208,6 +225,38 @@ namespace GalraNo.GaldaRel.Practice
             foreach (SSOEnabledPracticesEntity practice in newlyAssigned)
                 if (practice.ModifyTimestamp >= lastRun)
                     Load(cdb, Select + " AND pp.nx_practice_id = @nx_practice_id", new SmartParam("@nx_practice_id", practice.NxPracticeId));
+        }
+
+        private const string ProfileSelect = "SELECT person_id, first_name, last_name, email_address, practice_id FROM profile WHERE ";
+
+        /// <summary>The portal profile (table profile) of a person.</summary>
+        public GaldaRelPatientCollection(ClientDatabaseConnection cdb, string personId)
+        {
+            LoadProfiles(cdb, ProfileSelect + "person_id = @person_id", new SmartParam("@person_id", personId));
+        }
+
+        /// <summary>The profiles locked (or not) for at least the minutes given.</summary>
+        public GaldaRelPatientCollection(ClientDatabaseConnection cdb, bool locked, int minutes)
+        {
+            LoadProfiles(cdb, ProfileSelect + "account_locked_ind = @account_locked_ind AND lock_timestamp <= @locked_before ORDER BY lock_timestamp",
+                new SmartParam("@account_locked_ind", locked ? "Y" : "N"), new SmartParam("@locked_before", DateTime.Now.AddMinutes(-minutes)));
+        }
+
+        private void LoadProfiles(ClientDatabaseConnection cdb, string sql, params SmartParam[] parms)
+        {
+            using (IDataReader reader = cdb.Query(sql, CommandBehavior.Default, parms))
+            {
+                while (reader.Read())
+                {
+                    GaldaRelPatient patient = new GaldaRelPatient();
+                    patient.PersonId = Field(reader, 0);
+                    patient.FirstName = Field(reader, 1);
+                    patient.LastName = Field(reader, 2);
+                    patient.Email = Field(reader, 3);
+                    patient.PracticeId = Field(reader, 4);
+                    Add(patient);
+                }
+            }
         }
 
         private static List<string> Ids(SSOEnabledPracticesEntity[] practices)

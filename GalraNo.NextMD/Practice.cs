@@ -121,6 +121,20 @@ namespace GalraNo.GaldaRel.Practice
             : base(reader)
         { }
 
+        /// <summary>The practice that sends its portal mail from an address (or, where given, of that id); an exception where there is none.</summary>
+        public GaldaRelPractice(ClientDatabaseConnection cdb, string fromEmail, string practiceId)
+            : this()
+        {
+            GaldaRelPracticesCollection found = string.IsNullOrEmpty(practiceId)
+                ? new GaldaRelPracticesCollection(cdb, "UPPER(from_email) = UPPER(@from_email)", new SmartParam("@from_email", fromEmail))
+                : new GaldaRelPracticesCollection(cdb, practiceId);
+            if (found.Count == 0)
+                throw new Exception("No practice sends from " + fromEmail);
+            GaldaRelPractice p = found[0];
+            Id = p.Id; Name = p.Name; EnterpriseId = p.EnterpriseId; PracticeId = p.PracticeId; NxEnterpriseId = p.NxEnterpriseId;
+            NxSystemId = p.NxSystemId; HomeLinkUrl = p.HomeLinkUrl; FromEmail = p.FromEmail; EmailAlias = p.EmailAlias;
+        }
+
         public string EnterpriseId { get; set; }
 
         public string PracticeId { get; set; }
@@ -187,6 +201,20 @@ namespace GalraNo.GaldaRel.Practice
             }
         }
 
+        /// <summary>The practices not deleted (activeOnly), or all.</summary>
+        public GaldaRelPracticesCollection(ClientDatabaseConnection cdb, bool activeOnly)
+            : this(cdb, activeOnly ? "delete_ind = 'N' OR delete_ind IS NULL" : "1 = 1")
+        { }
+
+        internal GaldaRelPracticesCollection(ClientDatabaseConnection cdb, string condition, params SmartParam[] parms)
+        {
+            using (DBCommand cmd = cdb.CreateDBCommand(
+                "SELECT practice_id, practice_name, enterprise_id, nx_enterprise_id, nx_system_id, home_link_url, from_email, email_alias FROM practice WHERE " + condition + " ORDER BY practice_name", parms))
+            {
+                LoadFromDatabase(cdb, cmd);
+            }
+        }
+
         public GaldaRelPracticesCollection(ClientDatabaseConnection cdb, string practiceId)
         {
             using (DBCommand cmd = cdb.CreateDBCommand(
@@ -221,6 +249,30 @@ namespace GalraNo.GaldaRel.Practice
         /// <summary>The enterprise's id in the EMR database.</summary>
         public string EMRId { get; set; }
 
+        /// <summary>Whom to tell when the enterprise's site stops polling.</summary>
+        public string PrimaryNotificationEmail { get; set; }
+
+        public string SecondaryNotificationEmail { get; set; }
+
+        /// <summary>The machine, database and address the site's comm service last polled from.</summary>
+        public string CommServerMachineName { get; set; }
+
+        public string ClientDBVersion { get; set; }
+
+        public string ClientDBName { get; set; }
+
+        public string ClientIPAddress { get; set; }
+
+        /// <summary>When the site last connected (UpdateConnectionStats).</summary>
+        public DateTime? LastPollTime { get; set; }
+
+        /// <summary>Records whether the site's inactivity has been told.</summary>
+        public void UpdateNotificationSentFlag(ClientDatabaseConnection cdb, bool sent)
+        {
+            cdb.ExecuteNonQuery("UPDATE enterprise SET notification_sent_ind = @notification_sent_ind WHERE enterprise_id = @enterprise_id",
+                new SmartParam("@notification_sent_ind", sent ? "Y" : "N"), new SmartParam("@enterprise_id", Id));
+        }
+
         /// <summary>Stamps the enterprise's last connection with the current time; a failure is kept in LastErrorMessage.</summary>
         public void UpdateConnectionStats(ClientDatabaseConnection cdb)
         {
@@ -249,6 +301,28 @@ namespace GalraNo.GaldaRel.Practice
                 case "CLIENT_SERVICE_VERSION":
                     ClientServiceVersion = Convert.ToString(ExtractField(reader, index));
                     return true;
+                case "PRIMARY_NOTIFICATION_EMAIL":
+                    PrimaryNotificationEmail = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "SECONDARY_NOTIFICATION_EMAIL":
+                    SecondaryNotificationEmail = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "COMM_SERVER_MACHINE_NAME":
+                    CommServerMachineName = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "CLIENT_DB_VERSION":
+                    ClientDBVersion = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "CLIENT_DB_NAME":
+                    ClientDBName = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "CLIENT_IP_ADDRESS":
+                    ClientIPAddress = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "LAST_CONNECT_TIMESTAMP":
+                    object last = ExtractField(reader, index);
+                    LastPollTime = last == null ? (DateTime?)null : Convert.ToDateTime(last);
+                    return true;
                 default:
                     return base.SetValue(index, ref reader);
             }
@@ -267,6 +341,17 @@ namespace GalraNo.GaldaRel.Practice
             using (DBCommand cmd = cdb.CreateDBCommand(
                 "SELECT enterprise_id, enterprise_name, client_service_version FROM enterprise WHERE enterprise_id = @enterprise_id",
                 new SmartParam("@enterprise_id", enterpriseId)))
+            {
+                LoadFromDatabase(cdb, cmd);
+            }
+        }
+
+        /// <summary>The enterprises whose site has not connected for more than the minutes given and has not been told.</summary>
+        public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb, int minutesInactive)
+        {
+            using (DBCommand cmd = cdb.CreateDBCommand(
+                "SELECT * FROM enterprise WHERE last_connect_timestamp < @inactive_since AND (notification_sent_ind = 'N' OR notification_sent_ind IS NULL)",
+                new SmartParam("@inactive_since", DateTime.Now.AddMinutes(-minutesInactive))))
             {
                 LoadFromDatabase(cdb, cmd);
             }

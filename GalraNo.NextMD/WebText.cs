@@ -19,16 +19,60 @@ namespace GalraNo.GaldaRel.Practice
         /// <summary>The paystub / account opening e-mail.</summary>
         OnlineBillingBreakGlassAccountOpenedEMail = 6200,
         /// <summary>The break-glass e-mail.</summary>
-        OnlineBillingBreakGlassNotificationEMail = 7400
+        OnlineBillingBreakGlassNotificationEMail = 7400,
+        /// <summary>The appointment reminder e-mail (the value is not given by any source: the practices' rows use it).</summary>
+        Appointment_Reminder = 2000
+    }
+
+    /// <summary>A text with &lt;%name%&gt; tokens, rendered with the values of the objects it is sent for.</summary>
+    [Serializable]
+    public class GaldaRelTemplatedText : NGWebObject
+    {
+        public GaldaRelTemplatedText()
+        {
+            Value = string.Empty;
+        }
+
+        public GaldaRelTemplatedText(IDataReader reader)
+            : base(reader)
+        { }
+
+        public GaldaRelTemplatedText(GaldaRelTemplatedText src)
+            : base(src)
+        {
+            Value = src.Value;
+        }
+
+        /// <summary>The text, with its &lt;%name%&gt; tokens.</summary>
+        public string Value { get; set; }
+
+        /// <summary>The text with each configuration-option parameter's token (its name) replaced by its value.</summary>
+        public string RenderText(NGWebObject[] parms)
+        {
+            return RenderText(Value, parms);
+        }
+
+        /// <summary>A text with each configuration-option parameter's token (its name) replaced by its value.</summary>
+        public static string RenderText(string text, NGWebObject[] parms)
+        {
+            StringBuilder sb = new StringBuilder(text ?? string.Empty);
+            foreach (NGWebObject p in parms ?? new NGWebObject[0])
+            {
+                GalraNo.NextMD.ConfigurationOption option = p as GalraNo.NextMD.ConfigurationOption;
+                if (option != null && !string.IsNullOrEmpty(option.Name))
+                    sb.Replace(option.Name, option.Value ?? string.Empty);
+            }
+            return sb.ToString();
+        }
     }
 
     /// <summary>A text of a practice (table practice_web_text), rendered with the values of the objects it is sent for.</summary>
     [Serializable]
-    public class GaldaRelPracticeWebText : NGWebObject
+    public class GaldaRelPracticeWebText : GaldaRelTemplatedText
     {
         public GaldaRelPracticeWebText()
         {
-            NxPracticeId = Value = string.Empty;
+            NxPracticeId = string.Empty;
         }
 
         public GaldaRelPracticeWebText(IDataReader reader)
@@ -40,28 +84,11 @@ namespace GalraNo.GaldaRel.Practice
         {
             NxPracticeId = src.NxPracticeId;
             TextItem = src.TextItem;
-            Value = src.Value;
         }
 
         public string NxPracticeId { get; set; }
 
         public GaldaRelPracticeWebTextItems TextItem { get; set; }
-
-        /// <summary>The text, with its &lt;%name%&gt; tokens.</summary>
-        public string Value { get; set; }
-
-        /// <summary>The text with each configuration-option parameter's token (its name) replaced by its value.</summary>
-        public string RenderText(NGWebObject[] parms)
-        {
-            StringBuilder sb = new StringBuilder(Value ?? string.Empty);
-            foreach (NGWebObject p in parms ?? new NGWebObject[0])
-            {
-                GalraNo.NextMD.ConfigurationOption option = p as GalraNo.NextMD.ConfigurationOption;
-                if (option != null && !string.IsNullOrEmpty(option.Name))
-                    sb.Replace(option.Name, option.Value ?? string.Empty);
-            }
-            return sb.ToString();
-        }
 
         protected override bool SetValue(int index, ref IDataReader reader)
         {
@@ -181,6 +208,16 @@ namespace GalraNo.GaldaRel.PHR
             cdb.ExecuteNonQuery("INSERT INTO nx_phr_document (row_id, nx_practice_id, person_id, document_xml, create_timestamp) VALUES (@row_id, @nx_practice_id, @person_id, @document_xml, @create_timestamp)",
                 new SmartParam("@row_id", Guid.NewGuid().ToString().ToUpper()), new SmartParam("@nx_practice_id", practiceId), new SmartParam("@person_id", personId),
                 new SmartParam("@document_xml", phrXml), new SmartParam("@create_timestamp", DateTime.Now));
+            return true;
+        }
+
+        /// <summary>Stores a posted PDF record from the address of a practice's mail (where given, for a person).</summary>
+        public static bool SavePHRPDFDocument(byte[] pdf, ClientDatabaseConnection cdb, string fromEmail, string personId)
+        {
+            GalraNo.GaldaRel.Practice.GaldaRelPractice practice = new GalraNo.GaldaRel.Practice.GaldaRelPractice(cdb, fromEmail, "");
+            cdb.ExecuteNonQuery("INSERT INTO nx_phr_document (row_id, nx_practice_id, person_id, document_pdf, create_timestamp) VALUES (@row_id, @nx_practice_id, @person_id, @document_pdf, @create_timestamp)",
+                new SmartParam("@row_id", Guid.NewGuid().ToString().ToUpper()), new SmartParam("@nx_practice_id", practice.PracticeId), new SmartParam("@person_id", personId),
+                new SmartParam("@document_pdf", pdf), new SmartParam("@create_timestamp", DateTime.Now));
             return true;
         }
 

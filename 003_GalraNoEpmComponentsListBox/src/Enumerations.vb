@@ -16,6 +16,20 @@ Public Enum AlignConstants
     LeftTop = Left
     ' Another version's style (100 EligibilityReferral), no counterpart here.
     Flat = 9601
+    ' Another version's names (229 ReportsFilter).
+    vbLeftJustify = Left
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    BottomLeftBackSlant = 9801
+    ModeText = 9802
+    VB6 = 9803
+    ' Another version's names (184 ReportLibrary).
+    TDLeft = Left
+    LeftAlign = Left
+    AlignLeft = Left
+    LeftTopIsZero = Left
+    vbAlignNone = [Default]
+    ' Person lookup (094): names its screens use.
+    None = 9401
 End Enum
 
 ''' <summary>
@@ -34,6 +48,10 @@ Public Enum ColumnStylesEx
     cellNormal = &H2000
     colStyleLeft = &H4000
     colStyleCenter = &H8000
+    ' Column styles the insurance screens (060 Insurance) set: a hidden column and one that takes
+    ' no clicks. No bit above stands for them and ColumnStyle does not act on these bits.
+    LBS_HIDE = &H10000
+    NGNoClick = &H20000
 End Enum
 
 ''' <summary>
@@ -43,6 +61,11 @@ Public Enum HeaderStyles
     Left = 0
     Center = 2
     Right = 3
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    Auto = 9801
+    ' Person lookup (094): names its screens use.
+    LabelHdr = 9401
+    Text = 9402
 End Enum
 
 
@@ -98,6 +121,12 @@ Public Enum ListBoxHeaderAppearance
     [Default] = headerNone
     No3D = headerText
     Etched = headerButton
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    pHeader_Multiline = 9801
+    ' Another version's names (229 ReportsFilter).
+    Outlook2007 = 9901
+    ' Person lookup (094): names its screens use.
+    blnFlat = headerText
 End Enum
 
 
@@ -120,6 +149,11 @@ Public Enum ListBoxScrollBarConstants
     scrollBothDis = 6
     scrollVertOnly = 7
     scrollNoneReally = 8
+    ' Another version's names (229 ReportsFilter).
+    sbVertical = scrollVert
+    ' Person lookup (094): names its screens use.
+    ListBoxScrollBarHorizontal = scrollHorz
+    sbBoth = scrollBoth
 End Enum
 
 
@@ -156,6 +190,9 @@ Public Enum ListBoxSort
     ngLBDescending = sortDescending
     ' Another version's name (166 SystemSetup): the cell text, ascending.
     ecAlphabetic = sortAscending
+    ' Person lookup (094): names its screens use.
+    lbLabelSorting = 9401
+    lbNumericSorting = 9402
 End Enum
 
 Public Enum ListboxNoFocusStyle
@@ -175,6 +212,11 @@ Public Enum ListboxSelectStyle
     selectCellCurrent = 3
     ' Another version's name (166 SystemSetup): the whole row is highlighted.
     FullRowHilight = selectAll
+    ' Another version's style (184 ReportLibrary), no counterpart here.
+    MultiSelectSimple = 18401
+    ' Another version's names (229 ReportsFilter).
+    Region = 9901
+    lsHighlightCellText = 9902
 End Enum
 
 
@@ -212,6 +254,11 @@ Public Enum PictureHAlignments
     ' Another version's names (166 SystemSetup).
     ccHLeft = Left
     ccHRight = Right
+    ' Another version's names (229 ReportsFilter).
+    lsHACenter = Center
+    ' Person lookup (094): names its screens use.
+    PicCenter = Center
+    PictureLeft = Left
 End Enum
 
 ''' <summary>

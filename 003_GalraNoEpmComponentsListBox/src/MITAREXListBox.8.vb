@@ -84,6 +84,46 @@ Partial Public Class MITAREXListBox
 		cmChar = OneCharacter
 		' Another version's mode (100 EligibilityReferral), no counterpart here.
 		mmCharModeANum = 9601
+		' Another version's names (229 ReportsFilter).
+		[Char] = OneCharacter
+		AnyUpperCase = 9901
+	    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+	    Ascii = 9801
+	    ModeText = 9802
+		' Another version's modes (184 ReportLibrary), no counterpart here.
+		Both = 18401
+		UpperCase = 18402
+		NoFilter = 18403
+		ControlCharacters = 18404
+		' Person lookup (094): names its screens use.
+		BetweenSelectedRow = 9401
+		cmAlphaNumeric = 9402
+		[Default] = 9403
+		InsertMode = 9404
+		LetterAndNumbers = 9405
+		MITAREX_FILTER = 9406
+		ModeNormal = 9407
+		NumericText = 9408
+	End Enum
+
+	''' <summary>
+	''' A totals list's subtotal kinds and cell columns (184 ReportLibrary): the columns are the
+	''' ones its Totals list puts sum, average, count and total in (2 to 5), and the kinds follow
+	''' that order.
+	''' </summary>
+	Public Enum eSubType
+		SUM = 1
+		AVE = 2
+		CNT = 3
+	End Enum
+	Public Enum eTotType
+		SUB_SUM = 2
+		SUB_AVE = 3
+		SUB_CNT = 4
+		TOT_SUM = 5
+	End Enum
+	Public Enum ePictureHAlign
+		Center = PictureHAlignments.Center
 	End Enum
 
 

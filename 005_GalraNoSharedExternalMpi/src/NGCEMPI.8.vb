@@ -647,4 +647,53 @@ Partial Public Class NGCEMPI
 
     End Function
 
+
+    ''' <summary>
+    ''' Reads the person with this external ID from the external MPI into the Return* lists and
+    ''' Count (094 person screens), as GetEMPIByExtId asks the index.
+    ''' </summary>
+    Public Sub GetPerson(ByVal sExternalID As String)
+        FindPatients(Nothing, Nothing, Nothing, sExternalID, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Searches the external MPI by the name and sex set on this object (094 person lookup); the
+    ''' matches fill the Return* lists and Count. The index's filter has no field for the
+    ''' caller's further attributes, so asAttributes is not sent.
+    ''' </summary>
+    Public Sub FindPerson(ByRef asAttributes As Object)
+        FindPatients(msLastName, msFirstName, msGender, Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' The external ID of the person the index holds under this internal number (094), or Nothing.
+    ''' </summary>
+    Public Function GetEEByMRN(ByVal sMRN As String) As String
+        FindPatients(Nothing, Nothing, Nothing, Nothing, sMRN)
+        If mlCount > 0 Then Return ReturnExternalID(1)
+        Return Nothing
+    End Function
+
+    Private Sub FindPatients(ByVal sLastName As String, ByVal sFirstName As String, ByVal sSex As String, ByVal sExternalID As String, ByVal sInternalID As String)
+        Dim cEMPIService As New PatientServicesProxy
+        Dim filter As New PatientFilter
+        Dim proxyUserCtx As New ProxyUserContext
+        Dim colPats As PatientCollection
+
+        cEMPIService.Connect(GetDiscoveryEMPIURL())
+        filter.LastName = sLastName
+        filter.FirstName = sFirstName
+        filter.Sex = sSex
+        filter.ExternalPatientId = sExternalID
+        filter.InternalPatientId = sInternalID
+        proxyUserCtx.EnterpriseId = mcMisc.EnterpriseID
+        proxyUserCtx.PracticeId = mcMisc.PracticeID
+        proxyUserCtx.UserId = mcMisc.User
+        proxyUserCtx.ExternalSystemId = msExtSysId
+        LogEvent(TypeName(Me), "FindPatients", "Call cQRProxy.FindPatient")
+        colPats = cEMPIService.FindPatient(filter, proxyUserCtx)
+        LogEvent(TypeName(Me), "FindPatients", "Exit cQRProxy.FindPatient")
+        mlCount = colPats.Count
+        PopResultsEMPI(colPats)
+    End Sub
 End Class

@@ -423,6 +423,20 @@ Partial Public Class NGCEMPI
     Enum ngMPIMode
         ngMPIModeGalraNoOnly
         ngMPIModeExternal
+        ' Person lookup (094): names its screens use.
+        Enabled = 9401
+        Enterprise = 9402
+        Legacy = 9403
+        MPI_Client = 9404
+        MultiSite = 9405
+        ngFull = 9406
+        ngMPIAdvanced = 9407
+        ngMPIBoth = 9408
+        ngMPIConsumer = 9409
+        ngMPIEnabled = 9410
+        ngMPIModeNormal = 9411
+        ngWoodside = 9412
+        PatientFile = 9413
     End Enum
     ' Constant holding the "External System ID" type for the external MPI ID
     ' No RECDEFS.cls defined value used here.

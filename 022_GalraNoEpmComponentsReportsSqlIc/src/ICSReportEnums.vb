@@ -46,3 +46,58 @@ Namespace Global.GalraNo.Epm
         Practice = Global.GalraNo.Epm.Components.Reports.Misc.ReportTempTbls.mmPracticeTempTbl
     End Enum
 End Namespace
+
+' The productivity-filed report's names; each value is what modScanFileProductivity (the same
+' report's copy with literals) sets on the same column or statement.
+Public Enum FormatType As Short
+    eUpperAllChar = 16  ' name columns (170 TransTypeFormat.mmFormatFullName)
+    eNumeric = 54       ' Doc Nbr (170 TransTypeFormat.mmFormatCounter)
+    eRound = 67         ' Pages (170 TransTypeFormat.mmFormatNullToZero)
+End Enum
+
+Namespace Global.GalraNo.Epm.Components.Reports
+    Public Enum SQLStatementType As Byte
+        ' FilterSQLType of every statement: modScanFileProductivity sets 1.
+        NGTransTS = 1
+    End Enum
+End Namespace
+
+' The provider signature report's names; each value is what the part's other ICS reports
+' (modScanFileProductivity, modBatchStatusRpt, modUnFiledDocumentsRpt) set as a number on the same
+' temp table, filter or column.
+Public Enum eTempTableTypes As Byte
+    eFA = ReportTempTbls.mmCustomTempTbl            ' the "FA" report-rows table: 1
+    ePR = ReportTempTbls.mmPracticeTempTbl          ' "PR": 6
+    eCR = ReportTempTbls.mmCreatedByTempTbl         ' "CR": 68
+    eMO = ReportTempTbls.mmModifiedByTempTbl        ' "MO": 69
+End Enum
+
+Public Enum eFilterSQLType As Byte
+    gePrimarySQL = 1    ' every statement's FilterSQLType is 1 in the other reports
+End Enum
+
+Public Enum eFieldTypes As Short
+    giFT_DateRange = ReportFilterFields.mmDateFilter        ' the date-range filters: 1
+    giFT_EmployeeLkUp = ReportFilterFields.mmTabFilter      ' the temp-table (practice/user) filters: 21
+    ' The "Statuses" filter: 229's filter form shows the provider-signature status list
+    ' (MMLoadICSProviderSigStatusCombo, default "none") for DataType 41.
+    giFT_MultiDrop = ReportFilterFields.mmProviderSigStatusFilter
+End Enum
+
+Public Enum eFilterSQLStmt As Short
+    ' SQLStatement is the index of the statement a filter is added to (010 frmRptDesigner.25);
+    ' these filters use the aliases pii and d of gacTransTS(2), as the other reports' filters use 2.
+    geSecondarySQL = 2
+End Enum
+
+Public Enum eSortBreakColType As Byte
+    eHidden = 1         ' Practice ID: the other reports set 1 (134 ReportFields.mmReportPracticeID)
+    eGroupBreak = 4     ' Prac Name: the other reports set 4 (134 ReportFields.mmReportPracticeName)
+End Enum
+
+Public Enum eFormatColumn As Short
+    ftNoFormat = 0      ' Bch Name, Bch Status, Stat Id: 0
+    eWholeNumber = 9    ' Pages: 9 in modBatchStatusRpt and modUnFiledDocumentsRpt (170 mmFormatInt)
+    esUserObjButton = 16 ' name columns: 16
+    eTimeStamp = 101    ' timestamp columns with their _tz: 101 (170 mmFormatDateTimeDateTimeTZ)
+End Enum

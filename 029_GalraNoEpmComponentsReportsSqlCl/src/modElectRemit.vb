@@ -74,7 +74,7 @@ Module modElectRemit
         Next i
 
         ' Create the temp table
-        sSQL = gcODBC.CreateTempTableConversion(sTempTableTrans) & " ("
+        sSQL = gcODBC.CreateTempTableConversion(sTempTableTrans, Nothing) & " ("
         sSQL = sSQL & "practice_id char(4) "
         sSQL = sSQL & ", practice_name varchar(50) "
         sSQL = sSQL & ", dos_file_name char(255) "

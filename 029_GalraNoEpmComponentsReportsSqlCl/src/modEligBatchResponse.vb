@@ -117,7 +117,7 @@ Module modEligBatchResponse
 
         sbSQLInclude.Clear().Append("  Section :-   Preparing SQl for temp table creation")
         ' Prepare the SQL
-        sSql = gcODBC.CreateTempTableConversion(stempTableName)
+        sSql = gcODBC.CreateTempTableConversion(stempTableName, Nothing)
         sSql = sSql & " (practice_name varchar(40)"
         sSql = sSql & ", payer_name varchar(40)"
         ' 125 characters allows for three name parts plus the separator text.

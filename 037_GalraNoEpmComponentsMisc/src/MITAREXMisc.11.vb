@@ -60,6 +60,8 @@ Public Enum ClaimTypeEnum
 	' The secondary paper claim and the other claim type the business model compares payers with (113).
 	ctHCFASecondary = 26
 	cueNGOther = 27
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    ngClaimMSPPIP = 9801
 End Enum
 
 ''' <summary>
@@ -128,6 +130,23 @@ Public Enum DateComboSelections
 	mmDtFiscalLastYear = 32
 	mmDtFiscalLast2Years = 33
 	mmDtFiscalLast3Years = 34
+	' Another version's names (229 ReportsFilter).
+	Today = mmDtToday
+	Yesterday = mmDtYesterday
+	CustomDate = mmDtCustomDate
+	NoDateSelection = mmDtNoFilter
+	ThisMonthEnd = 9901
+	PreviousMonthEnd = 9902
+	ThisFirstQuarterEnd = 9903
+	ThisSecondQuarterEnd = 9904
+	ThisThirdQuarterEnd = 9905
+	ThisFourthQuarterEnd = 9906
+	ThisYearEnd = 9907
+	PreviousYearEnd = 9908
+	ThisFiscalPeriodEnd = 9909
+	PreviousFiscalPeriodEnd = 9910
+	mmeDateRange = 9911
+	NGEPMDBDATESELECTEDRANGE = 9912
 End Enum
 
 ''' <summary>
@@ -139,6 +158,12 @@ Public Enum EmployerLookupSearchMode
 	ngEmployerLookupSearchChartGuar = 2		'output result to the Guarantor panel
 	ngEmployerLookupSearchEncGuar = 3		'output result to the Encounter Maint Guar screen
 	ngEmployerLookupSearchInsEmp = 4		'output result to the Employer defined in insurance dialog
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    ngAdmitRegDischargeSearch = 9801
+	' Person lookup (094): names its screens use.
+	mfMultiFile = 9401
+	ngAddPerson = 9402
+	UpdateMode = 9403
 End Enum
 
 'not used in the PIMS
@@ -148,6 +173,14 @@ Public Enum HelpFileEnum
 	GalraNo_BBP = 2
 	' The system administration help file (166 SystemSetup).
 	SystemAdmin = 3
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    PLAY = 9801
+    PMA = 9802
+	' Person lookup (094): names its screens use.
+	DOCU_HELP = 9401
+	PersonLookup = 9402
+	PracticeManagement = GalraNo_EPM
+	PT_HELP = 9403
 End Enum
 
 ''' <summary>
@@ -227,6 +260,14 @@ Public Enum HelpTopicEnum
     BBP_Email = 60 'TechTrak PAN-1080
 	' The security groups reference page in the system administration help (166 SystemSetup).
 	SecurityGroupsRef = 61
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    DOCTORS_SCREEN = 9801
+	' Person lookup (094): names its screens use.
+	EmployerLookup = Employer_Lookup
+	ngAddModifyPerson = Add_Person
+	PER_LOOKUP_IMAGES = 9401
+	PT_LOOKUP = Patient_Lookup
+	PT_PLLOOKUP = 9402
 End Enum
 
 ''' <summary>
@@ -257,6 +298,8 @@ Public Enum InsuranceTypeEnum
 	ngInsTypeMedicareSecVeteransAdmin = 22
 	ngInsTypeMedicareSecDisabledBene = 23
 	ngInsTypeMedicareSecOtherLiability = 24
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    ngInsTypeMedicare = 9801
 End Enum
 
 Public Enum LocaleConstants
@@ -274,6 +317,22 @@ Public Enum LookupSearchStatus
 	ngLookupStatusNewPerson = 3
 	ngLookupStatusCancelled = 4
 	ngLookupStatusFoundEmployer = 5
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    ngAddEmployer = 9801
+	' Person lookup (094): names its screens use.
+	AddPatient = 9401
+	lssClosed = ngLookupStatusCancelled
+	lssNotDefined = ngLookupStatusUndefined
+	lssSelected = ngLookupStatusFoundEmployer
+	ngAdd = 9402
+	ngLookupNew = ngLookupStatusNewPerson
+	ngLookupSearchMode = 9403
+	ngModify = 9404
+	ngOKPressed = 9405
+	ngOpenPatientPressed = 9406
+	ngPatientSelected = ngLookupStatusFoundPatient
+	ngSearchAdd = 9407
+	ngSearchFiles = 9408
 End Enum
 
 ''' <summary>
@@ -356,6 +415,61 @@ Public Enum SourceApplication
 	ngSrcSuperbill = 132
 	ngSrcTabletApp = 133
 	ngriskConnect = 134
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    APP_PATIENT = 9801
+    FromPE = 9802
+    FrontOffice = 9803
+    ORM = 9804
+    VB6 = 9805
+	' Person lookup (094): names its screens use.
+	ClinicalSummary = 9401
+	DCM_IDENTIFY = 9402
+	DictationAndReporting = 9403
+	DrWhocares = 9404
+	eICSDNR = 9405
+	ePUCDNR = 9406
+	eSAActiveStations = 9407
+	eSAEMR = 9408
+	eSAPopup = 9409
+	eSASecurity = 9410
+	eSASuperbill = 9411
+	eSchedule = 9412
+	GalraNoEnterprise = 9413
+	ImmunizationUI = 9414
+	LaunchedFromExtPMM = 9415
+	LaunchedFromPortNews = 9416
+	LaunchedFromZFORM = 9417
+	lngSourceComplete = 9418
+	lngSourceImageGroup = 9419
+	lngSourceRadImaging = 9420
+	lngSourceScheduler = 9421
+	lngSourceWhoWhen = 9422
+	miGalraNo = 9423
+	miNextMD = 9424
+	miPatientPortal = 9425
+	miUnknown = 9426
+	MMGear = 9427
+	MMPIMAGEPAC = 9428
+	MPI = 9429
+	msMMPlaybook = 9430
+	ngMaterialsMgt = 9431
+	ngPharmacy = 9432
+	ngScheduling = 9433
+	ngSourceBillingLink = 9434
+	ngSourceCapitation = 9435
+	ngSourceCustomChart = 9436
+	ngSourceMedicalDocManagement = 9437
+	ngSourceNDC = 9438
+	ngSourceOptical = 9439
+	ngSourceWorkqueue = 9440
+	ORDERPLUS = 9441
+	PatientAccess = 9442
+	PatientAccounting = 9443
+	PMC = 9444
+	Scanning = 9445
+	Scheduling = 9446
+	Scheduling_Setup = 9447
+	Situator = 9448
 End Enum
 
 ''' <summary>
@@ -367,6 +481,22 @@ Public Enum SourceCallingForm
 	ngSourceCallingFormEncounter = 2
 	ngSourceCallingFormScheduling = 3
 	ngSourceCallingFormSchedulingToolTip = 4
+	' Person lookup (094): names its screens use.
+	ApptSchedScrn = 9401
+	msCallingAdmissions = 9402
+	ngBusiness = 9403
+	ngPerson = 9404
+	ngReqEncOpenDialog = 9405
+	NoForm = ngSourceCallingFormUndefined
 End Enum
 
+
+''' <summary>
+''' The employer screen's status (094 frmAMEmployer): saved and cancelled, as the numbers the person
+''' screen reads back from it (3011 saved, 3006 cancelled).
+''' </summary>
+Public Enum DBStatus
+	ngiCancelEmployer = 3006
+	ngiUpdateEmployer = 3011
+End Enum
 #End Region

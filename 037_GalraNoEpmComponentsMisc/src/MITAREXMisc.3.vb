@@ -66,7 +66,7 @@ ErrorHandler:
     Public Function StringParse(ByVal sText As String,
                                 ByVal sSeparator As String,
                                 ByVal iFrom As Integer,
-                                ByVal iThru As Integer) As String
+                                Optional ByVal iThru As Integer = 0) As String
 
         Dim iEndsWithSeparator As Integer
         Dim iPos As Integer = 0

@@ -800,7 +800,7 @@ namespace GalraNo.Hie.Discrete.UI
 
                     // Surescripts medication history is requested only when the caller allows it
                     // and the reconciliation covers medications or all types.
-                    bool getMedHistory = showMedHistory && (reconType == ClinicalInfoReconType_Enum.AllTypes || reconType == ClinicalInfoReconType_Enum.Medications);
+                    bool getMedHistory = showMedHistory && (reconType == ClinicalInfoReconType_Enum.All || reconType == ClinicalInfoReconType_Enum.Medications);
 
                     presenter.ShowPatientDocs(isEnterpriseChartOn, getMedHistory);
 

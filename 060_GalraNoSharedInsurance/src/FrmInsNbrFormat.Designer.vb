@@ -90,7 +90,7 @@
         Me.lstListing.IgnoreSearchEvents = False
         Me.lstListing.Location = New System.Drawing.Point(8, 62)
         Me.lstListing.Name = "lstListing"
-        Me.lstListing.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.LEFT_ALIGN
+        Me.lstListing.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstListing.Size = New System.Drawing.Size(369, 164)
         Me.lstListing.TabIndex = 2
         '
@@ -141,8 +141,8 @@
         'pnlHelpNote
         '
         Me.pnlHelpNote.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
-        Me.pnlHelpNote.BevelInner = GalraNo.Epm.Components.UI.MITAREXPanel.BevelSettings.BEV_NONE
-        Me.pnlHelpNote.BevelOuter = GalraNo.Epm.Components.UI.MITAREXPanel.BevelSettings.BEV_NONE
+        Me.pnlHelpNote.BevelInner = GalraNo.Epm.Components.UI.MITAREXPanel.BevelSettings.NoneBevel
+        Me.pnlHelpNote.BevelOuter = GalraNo.Epm.Components.UI.MITAREXPanel.BevelSettings.NoneBevel
         Me.pnlHelpNote.BorderWidth = 0
         Me.pnlHelpNote.Controls.Add(Me._lblHelpText_6)
         Me.pnlHelpNote.Controls.Add(Me._lblHelpText_4)

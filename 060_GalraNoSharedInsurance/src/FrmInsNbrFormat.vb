@@ -174,7 +174,7 @@ Friend Class frmInsNbrFormat
 
 		' *** Set Default cursor
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.RESET_STATUSBAR_FORMS, Nothing)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing)
 
 		' *** Set form defaults and read-only properties
         mcMisc.SetFormDefaults(Me, True)

@@ -211,7 +211,7 @@ Partial Class ModalEncLookup
         Me.lstListing.Location = New System.Drawing.Point(10, 15)
         Me.lstListing.Name = "lstListing"
         Me.lstListing.Parent = Me.fraEncounters
-        Me.lstListing.RowColTextStyle = Global.GalraNo.Epm.Components.ListBox.AlignConstants.ListBoxAlignLeft
+        Me.lstListing.RowColTextStyle = Global.GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstListing.ScrollTips = False
         Me.lstListing.Size = New System.Drawing.Size(706, 163)
         Me.lstListing.TabIndex = 14

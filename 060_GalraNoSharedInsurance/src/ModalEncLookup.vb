@@ -425,7 +425,7 @@ Partial Public Class ModalEncLookup
             .ColumnText(14) = "Patient Type"
             .ColumnText(15) = "Rendering"
 
-            .ColumnStyle(5) = Epm.Components.ListBox.AlignConstants.ListBoxAlignRight
+            .ColumnStyle(5) = Epm.Components.ListBox.AlignConstants.Right
             .ColumnStyle(4) = CType(256, Long)
             .ColumnStyle(6) = CType(256, Long)
 
@@ -685,7 +685,7 @@ Partial Public Class ModalEncLookup
 
 #Region "Control Events"
     Private Sub cboServiceLocation_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboServiceLocation.ClickEvent
-        gcEventSettings.UseObject(cboServiceLocation, Epm.Components.EventSettings.EventAction.ClickEvent)
+        gcEventSettings.UseObject(cboServiceLocation, Epm.Components.EventSettings.EventAction.ngEAClickCombo)
         ValidateSearch()
     End Sub
 
@@ -695,7 +695,7 @@ Partial Public Class ModalEncLookup
 
     Private Sub cboServiceLocation_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboServiceLocation.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventSettings.UseObject(cboServiceLocation, Epm.Components.EventSettings.EventAction.DropDown)
+            gcEventSettings.UseObject(cboServiceLocation, Epm.Components.EventSettings.EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
@@ -705,7 +705,7 @@ Partial Public Class ModalEncLookup
 
 
     Private Sub cboSex_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboSex.ClickEvent
-        gcEventSettings.UseObject(cboSex, Epm.Components.EventSettings.EventAction.ClickEvent)
+        gcEventSettings.UseObject(cboSex, Epm.Components.EventSettings.EventAction.ngEAClickCombo)
         ValidateSearch()
     End Sub
     Private Sub cboSex_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboSex.CloseUp
@@ -713,7 +713,7 @@ Partial Public Class ModalEncLookup
     End Sub
     Private Sub cboSex_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboSex.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventSettings.UseObject(cboSex, Epm.Components.EventSettings.EventAction.DropDown)
+            gcEventSettings.UseObject(cboSex, Epm.Components.EventSettings.EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
@@ -770,9 +770,9 @@ Partial Public Class ModalEncLookup
 
     Private Sub MMFindEncounters()
 
-        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.Searching, vbNullString)
+        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.mmStatusSearching, vbNullString)
         SQL("ENCOUNTERSEARCH")
-        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.Clear, vbNullString)
+        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
 
     End Sub
 
@@ -862,9 +862,9 @@ Partial Public Class ModalEncLookup
         ' When the practice preference is on, the SSN box keeps its default behaviour; otherwise
         ' its mask is applied.
         If mcODBC.GetPracticePref(Epm.Components.App.PreferenceKeyID.PtePtSearchOptibrHicNoyesno, False) Then
-            mcEventSettings.UseObject(txtSSNbr, Epm.Components.EventSettings.EventAction.Default)
+            mcEventSettings.UseObject(txtSSNbr, Epm.Components.EventSettings.EventAction.ngEAUndefined)
         Else
-            mcEventSettings.UseObject(txtSSNbr, Epm.Components.EventSettings.EventAction.SetMask)
+            mcEventSettings.UseObject(txtSSNbr, Epm.Components.EventSettings.EventAction.ngEALoadSSN)
         End If
 
         msSortOrder = vbNullString
@@ -948,7 +948,7 @@ Partial Public Class ModalEncLookup
         End Select
 
 
-        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.Clear, vbNullString)
+        mcPlaybook.MMStatusMsg(Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
         System.Windows.Forms.Cursor.Current = Cursors.Default
 
     End Sub
@@ -1299,7 +1299,7 @@ Partial Public Class ModalEncLookup
                 Exit Sub
             End If
 
-            If AreaType = Epm.Components.ListBox.AreaTypeConstants.ListBoxOnHeader Then
+            If AreaType = Epm.Components.ListBox.ListBoxAreaType.constColumn Then
                 MMSortList(ColNum)
             End If
 
@@ -1310,7 +1310,7 @@ Partial Public Class ModalEncLookup
     Private Sub lstListing_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstListing.ItemDblClick
 
         ' Double-clicks on the header are left to ItemClick, which sorts.
-        If AreaType <> Epm.Components.ListBox.AreaTypeConstants.ListBoxOnCell Then
+        If AreaType <> Epm.Components.ListBox.ListBoxAreaType.constText Then
             Exit Sub
         End If
 
@@ -1736,7 +1736,7 @@ Partial Public Class ModalEncLookup
         ' decides where the arrow goes.
         If vReset Then
             lstListing.ColumnPicture(m_iSortedColumn) = Nothing
-            lstListing.SortDependents(-1, mclstListing.SortColumn(ngEncounterNbr), Epm.Components.ListBox.ListBoxSort.ListBoxDescending, False, "")
+            lstListing.SortDependents(-1, mclstListing.SortColumn(ngEncounterNbr), Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
             lstListing.ColumnPicture(ColNum) = pSortDesc
             m_iSortedColumn = ColNum
         Else
@@ -1747,11 +1747,11 @@ Partial Public Class ModalEncLookup
                 ' Equals on an Image compares the object itself, so this matches only the pSortAsc
                 ' instance set below.
                 If lstListing.ColumnPicture(ColNum) IsNot Nothing AndAlso lstListing.ColumnPicture(ColNum).Equals(pSortAsc) Then
-                    lstListing.SortDependents(-1, mclstListing.SortColumn(ColNum), Epm.Components.ListBox.ListBoxSort.ListBoxDescending, False, "")
+                    lstListing.SortDependents(-1, mclstListing.SortColumn(ColNum), Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
                     lstListing.ColumnPicture(ColNum) = pSortDesc
                 Else
                     lstListing.ColumnPicture(m_iSortedColumn) = Nothing
-                    lstListing.SortDependents(-1, mclstListing.SortColumn(ColNum), Epm.Components.ListBox.ListBoxSort.ListBoxAscending, False, "")
+                    lstListing.SortDependents(-1, mclstListing.SortColumn(ColNum), Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                     lstListing.ColumnPicture(ColNum) = pSortAsc
                     m_iSortedColumn = ColNum
                 End If
@@ -1802,7 +1802,7 @@ Partial Public Class ModalEncLookup
 #Region "Event Code"
 
     Private Sub cboRendering_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboRendering.ClickEvent
-        gcEventSettings.UseObject(cboRendering, Epm.Components.EventSettings.EventAction.ClickEvent)
+        gcEventSettings.UseObject(cboRendering, Epm.Components.EventSettings.EventAction.ngEAClickCombo)
 
     End Sub
 
@@ -1812,7 +1812,7 @@ Partial Public Class ModalEncLookup
 
     Private Sub cboRendering_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboRendering.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            gcEventSettings.UseObject(cboRendering, Epm.Components.EventSettings.EventAction.DropDown)
+            gcEventSettings.UseObject(cboRendering, Epm.Components.EventSettings.EventAction.ngEADownArrowCombo)
         End If
     End Sub
 

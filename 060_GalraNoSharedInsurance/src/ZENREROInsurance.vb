@@ -562,7 +562,7 @@ Public Class ZENREROInsurance
         If mcEventSettings Is Nothing Then
             mcEventSettings = New GalraNo.Epm.Components.EventSettings.MITAREXEventSettings(mcMisc, mcODBC)
             ' Needs a connected database object, which is why it follows the ODBC step.
-            mcEventSettings.DefaultAreaCode = mcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.ngDefaultAreaCode, False)
+            mcEventSettings.DefaultAreaCode = mcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmDefAreaCode, False)
             mbDestroyEventSettings = True
         End If
 

@@ -194,7 +194,7 @@ Partial Friend Class frmAMEmployer
 				' button before them, so cmdIns.Left must be set first.
 				cmdAccount.Left = CInt(VB6.TwipsToPixelsX(VB6.PixelsToTwipsX(cmdIns.Left) + VB6.PixelsToTwipsX(cmdIns.Width) + 90))
 				cmdChange.Left = CInt(VB6.TwipsToPixelsX(VB6.PixelsToTwipsX(cmdAccount.Left) + VB6.PixelsToTwipsX(cmdAccount.Width) + 90))
-				If mcSecurity.CheckOperation(Epm.Components.Security.PermPosOperation.opAddInsurance) Then
+				If mcSecurity.CheckOperation(Epm.Components.Security.PermPosOperation.ngEmployerInsuranceAddition) Then
 					cmdIns.Enabled = True
 				Else
 					cmdIns.Enabled = False
@@ -221,7 +221,7 @@ Partial Friend Class frmAMEmployer
 				End If
 				cmdIns.Visible = True
 				cmdIns.Left = CInt(VB6.TwipsToPixelsX(120))
-				If mcSecurity.CheckOperation(Epm.Components.Security.PermPosOperation.opAddInsurance) Then
+				If mcSecurity.CheckOperation(Epm.Components.Security.PermPosOperation.ngEmployerInsuranceAddition) Then
 					cmdIns.Enabled = True
 				Else
 					cmdIns.Enabled = False
@@ -252,7 +252,7 @@ Partial Friend Class frmAMEmployer
 					cmdIns.Left = CInt(VB6.TwipsToPixelsX(VB6.PixelsToTwipsX(cmdWhoWhen.Left) + VB6.PixelsToTwipsX(cmdWhoWhen.Width) + 90))
 					cmdAccount.Visible = False
 				End If
-				If mcSecurity.CheckOperation(Epm.Components.Security.PermPosOperation.opAddInsurance) Then
+				If mcSecurity.CheckOperation(Epm.Components.Security.PermPosOperation.ngEmployerInsuranceAddition) Then
 					cmdIns.Enabled = True
 				Else
 					cmdIns.Enabled = False
@@ -314,7 +314,7 @@ Partial Friend Class frmAMEmployer
 				' Single quotes are doubled so the ID stays inside the SQL string literal.
 				.Where = "where person_id = '" & Replace(msPersonID, "'", "''") & "'"
 			End With
-			If mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asArray, iRows, lRows)) = Epm.Components.Misc.StatusEnum.Pass Then
+			If mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asArray, iRows, lRows)) = 9 Then ' MITAREXMisc.Process (037) hands back 9 for a call that returned 1
 				' The result array is read from index 1; the first row and column hold the count.
 				If CShort(asArray(1, 1)) = 0 Then
 					bRet = True

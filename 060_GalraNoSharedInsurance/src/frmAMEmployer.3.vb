@@ -298,7 +298,7 @@ TERM_:
             ' columns must move this index.
             .FormatCol(6) = TransTypeFormat.ngDateTime12Hr
         End With
-        lstExternal.ScrollBars = ListBoxScrollBarConstants.lbScrollBarBoth
+        lstExternal.ScrollBars = ListBoxScrollBarConstants.scrollBoth
         lButton = mcMisc.Process(mcODBC.DBTransMulti(lstExternal, oTrans, lRows, vRows))
         lstExternal.RecalcHorizontalExtent()
 TERM_:
@@ -315,7 +315,7 @@ ERROR_:
 
         ' Clicks outside the row contents, or with nothing selected, are ignored because
         ' OpenExternalMstrTable reads the selected row.
-        If AreaType <> ListBoxArea.lbContents Then Exit Sub
+        If AreaType <> ListBoxAreaType.constText Then Exit Sub
         If lstExternal.ListIndex <= -1 Then Exit Sub
         OpenExternalMstrTable()
 
@@ -357,7 +357,7 @@ ERROR_:
     ''' </summary>
     Private Sub EnableNonSecureFields()
 
-        If Not mcSecurity.CheckModuleViewAccess(PermPosModule.ngEmployer) Or Not mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngEmployer) Then
+        If Not mcSecurity.CheckModuleViewAccess(PermPosModule.ngMFEmployerSecure) Or Not mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngMFEmployerSecure) Then
             mbSecure = True
 
             cmdIns.Enabled = False

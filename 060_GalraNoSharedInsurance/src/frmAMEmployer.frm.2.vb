@@ -136,12 +136,12 @@ Partial Friend Class frmAMEmployer
                                 .Vars(5) = mtSecAddress.sState
                                 .Vars(6) = mtSecAddress.sZip
                                 .Vars(7) = mtSecAddress.sCountry
-                                .VarFormat(7) = TransTypeFormat.StringFormat
+                                .VarFormat(7) = TransTypeFormat.mmFormatText
                                 .Vars(8) = mtSecAddress.sCounty
-                                .VarFormat(8) = TransTypeFormat.StringFormat
-                                .FormatCol(7) = TransTypeFormat.StringFormat
-                                .FormatCol(8) = TransTypeFormat.StringFormat
-                                .Signature = SignatureFormat.SignatureAll
+                                .VarFormat(8) = TransTypeFormat.mmFormatText
+                                .FormatCol(7) = TransTypeFormat.mmFormatText
+                                .FormatCol(8) = TransTypeFormat.mmFormatText
+                                .Signature = SignatureFormat.ALL
                             End With
                         End If
                         Status = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -197,7 +197,7 @@ Partial Friend Class frmAMEmployer
                             moTrans(29) = txtWorkPhone
                             moTrans(30) = txtWorkPhoneExt
                             moTrans(31) = txtRetiredDt
-                            mcTrans.FormatCol(31) = TransTypeFormat.DateUsFormat
+                            mcTrans.FormatCol(31) = TransTypeFormat.mmFormatDate
                             moTrans(32) = chkPrimaryInd
                         End If
                         'Perform the Transaction
@@ -263,12 +263,12 @@ Partial Friend Class frmAMEmployer
             ' employer_id. Here sec_country_id is Vars(6) and sec_county_id is Vars(7); on insert
             ' they are Vars(7) and Vars(8). FormatCol(7) and (8) still refer to country_id and
             ' county_id in the main column list.
-            .VarFormat(6) = TransTypeFormat.StringFormat
+            .VarFormat(6) = TransTypeFormat.mmFormatText
             .Vars(7) = mtSecAddress.sCounty
-            .VarFormat(7) = TransTypeFormat.StringFormat
-            .FormatCol(7) = TransTypeFormat.StringFormat
-            .FormatCol(8) = TransTypeFormat.StringFormat
-            .Signature = SignatureFormat.SignatureAll
+            .VarFormat(7) = TransTypeFormat.mmFormatText
+            .FormatCol(7) = TransTypeFormat.mmFormatText
+            .FormatCol(8) = TransTypeFormat.mmFormatText
+            .Signature = SignatureFormat.ALL
 
         End With
     End Sub
@@ -487,10 +487,10 @@ Partial Friend Class frmAMEmployer
         mbDirty = True
     End Sub
     Private Sub txtFax_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFax.TextChanged
-        mcEventSettings.UseObject(txtFax, EventAction.lmEventActionGotFocus, Nothing)
+        mcEventSettings.UseObject(txtFax, EventAction.ngEAGotFocusPhone, Nothing)
     End Sub
     Private Sub txtFax_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFax.Leave
-        mcEventSettings.UseObject(txtFax, EventAction.lmEventActionLostFocus, Nothing)
+        mcEventSettings.UseObject(txtFax, EventAction.ngEALostFocusPhone, Nothing)
     End Sub
     Private Sub txtNote_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtNote.TextChanged
         mbDirty = True

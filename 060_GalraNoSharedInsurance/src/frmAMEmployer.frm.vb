@@ -272,7 +272,7 @@ PROC_ERR:
         ' line, so the handler still runs.
         If VB6.GetActiveControl().Handle.ToInt32 = cmdCancel.Handle.ToInt32 Then Exit Sub
         If mbLoading Then Exit Sub
-        mcEventSettings.UseObject(cboCountry, EventAction.ngInstance_80, vbNullString)
+        mcEventSettings.UseObject(cboCountry, EventAction.ngEAClickCombo, vbNullString)
 
         mbDirty = True
         On Error GoTo 0
@@ -285,7 +285,7 @@ PROC_ERR:
 
     Private Sub cboCountry_KeyDownEvent(ByVal eventSender As Object, ByVal eventArgs As KeyEventArgs) Handles cboCountry.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboCountry, EventAction.ngVB6_LISTBOX_Key_Down, vbNullString)
+            mcEventSettings.UseObject(cboCountry, EventAction.ngEADownArrowCombo, vbNullString)
         End If
     End Sub
 
@@ -295,7 +295,7 @@ PROC_ERR:
         ' The typed text is captured before the combo is reformatted and then found again, so the
         ' user's entry stays selected. An empty entry is not searched for.
         sDefault = cboCountry.Text
-        mcEventSettings.UseObject(cboCountry, EventAction.ngFormat_Combo, "ml_country")
+        mcEventSettings.UseObject(cboCountry, EventAction.ngEALostFocusStateCombo, "ml_country")
         If sDefault <> vbNullString Then mcMisc.ComboFindString(cboCountry, sDefault)
         ' The zip helper is told only after the country combo has been reformatted and reselected.
         mcZip.CountryLostFocus()
@@ -309,7 +309,7 @@ PROC_ERR:
     Private Sub cboCounty_ClickEvent(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles cboCounty.ClickEvent
 
         If mbLoading Then Exit Sub
-        mcEventSettings.UseObject(cboCounty, EventAction.ngInstance_80, vbNullString)
+        mcEventSettings.UseObject(cboCounty, EventAction.ngEAClickCombo, vbNullString)
 
         mbDirty = True
     End Sub
@@ -321,7 +321,7 @@ PROC_ERR:
 
     Private Sub cboCounty_KeyDownEvent(ByVal eventSender As Object, ByVal eventArgs As KeyEventArgs) Handles cboCounty.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboCounty, EventAction.ngVB6_LISTBOX_Key_Down, vbNullString)
+            mcEventSettings.UseObject(cboCounty, EventAction.ngEADownArrowCombo, vbNullString)
         End If
     End Sub
 
@@ -329,7 +329,7 @@ PROC_ERR:
         Dim sDefault As String
         cboCounty_ClickEvent(cboCounty, New System.EventArgs())
         sDefault = cboCounty.Text
-        mcEventSettings.UseObject(cboCounty, EventAction.ngFormat_Combo, "ml_county")
+        mcEventSettings.UseObject(cboCounty, EventAction.ngEALostFocusStateCombo, "ml_county")
         If sDefault <> vbNullString Then mcMisc.ComboFindString(cboCounty, sDefault)
     End Sub
 
@@ -343,12 +343,12 @@ PROC_ERR:
 
     Private Sub cboEmpStatus_ClickEvent(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles cboEmpStatus.ClickEvent
 
-        mcEventSettings.UseObject(cboEmpStatus, EventAction.ngInstance_80, vbNullString)
+        mcEventSettings.UseObject(cboEmpStatus, EventAction.ngEAClickCombo, vbNullString)
     End Sub
 
     Private Sub cboEmpStatus_KeyDownEvent(ByVal eventSender As Object, ByVal eventArgs As KeyEventArgs) Handles cboEmpStatus.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboEmpStatus, EventAction.ngVB6_LISTBOX_Key_Down, vbNullString)
+            mcEventSettings.UseObject(cboEmpStatus, EventAction.ngEADownArrowCombo, vbNullString)
         End If
     End Sub
 
@@ -365,12 +365,12 @@ PROC_ERR:
 
     Private Sub cboOccupation_ClickEvent(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles cboOccupation.ClickEvent
 
-        mcEventSettings.UseObject(cboOccupation, EventAction.ngInstance_80, vbNullString)
+        mcEventSettings.UseObject(cboOccupation, EventAction.ngEAClickCombo, vbNullString)
     End Sub
 
     Private Sub cboOccupation_KeyDownEvent(ByVal eventSender As Object, ByVal eventArgs As KeyEventArgs) Handles cboOccupation.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboOccupation, EventAction.ngVB6_LISTBOX_Key_Down, vbNullString)
+            mcEventSettings.UseObject(cboOccupation, EventAction.ngEADownArrowCombo, vbNullString)
         End If
     End Sub
 
@@ -378,7 +378,7 @@ PROC_ERR:
         Dim sDefault As String
         cboOccupation_ClickEvent(cboOccupation, New System.EventArgs())
         sDefault = cboOccupation.Text
-        mcEventSettings.UseObject(cboOccupation, EventAction.ngFormat_Combo, "ml_occupation")
+        mcEventSettings.UseObject(cboOccupation, EventAction.ngEALostFocusStateCombo, "ml_occupation")
         If sDefault <> vbNullString Then mcMisc.ComboFindString(cboOccupation, sDefault)
     End Sub
 
@@ -390,7 +390,7 @@ PROC_ERR:
     Private Sub cboState_ClickEvent(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles cboState.ClickEvent
 
         If mbLoading Then Exit Sub
-        mcEventSettings.UseObject(cboState, EventAction.ngInstance_80, vbNullString)
+        mcEventSettings.UseObject(cboState, EventAction.ngEAClickCombo, vbNullString)
 
         mbDirty = True
     End Sub
@@ -402,7 +402,7 @@ PROC_ERR:
 
     Private Sub cboState_KeyDownEvent(ByVal eventSender As Object, ByVal eventArgs As KeyEventArgs) Handles cboState.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboState, EventAction.ngVB6_LISTBOX_Key_Down, vbNullString)
+            mcEventSettings.UseObject(cboState, EventAction.ngEADownArrowCombo, vbNullString)
         End If
     End Sub
 
@@ -428,8 +428,8 @@ PROC_ERR:
         mbDirty = False
         ' The policy view is opened for this employer with "E", then a new insurance view. Both
         ' are skipped when no playbook was supplied.
-        If Not mcPlaybook Is Nothing Then mcPlaybook.MMPostMessage(QBCalls.ngQBAddViewPolicy, , msEmployerID, "E")
-        If Not mcPlaybook Is Nothing Then mcPlaybook.MMPostMessage(QBCalls.ngQBAddViewInsurance, , "NEW")
+        If Not mcPlaybook Is Nothing Then mcPlaybook.MMPostMessage(QBCalls.ngQBAddViewPolicy, Nothing, msEmployerID, "E")
+        If Not mcPlaybook Is Nothing Then mcPlaybook.MMPostMessage(QBCalls.ngQBAddViewInsurance, Nothing, "NEW")
     End Sub
 
 
@@ -558,7 +558,7 @@ PROC_ERR:
         SetupExternal()
         FormatForm()
         InitZip()
-        CheckFormPermissions(PermPosModule.ngPermModuleEmployers)
+        CheckFormPermissions(PermPosModule.ngMFEmployerSecure)
         EnableNonSecureFields()
         ' Dirty is set only after SQL("LOAD") and the setup calls, so any dirty flag raised while
         ' loading is overwritten. The guarantor and add modes start dirty so they count as unsaved

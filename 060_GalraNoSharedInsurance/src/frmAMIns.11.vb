@@ -69,8 +69,8 @@ Partial Friend Class frmAMIns
                         .FormatCol(1) = TransTypeFormat.COLUMN_NAME_2CHAR_SN
                         .FormatCol(2) = TransTypeFormat.COLUMN_SSN_F
                     Else
-                        .FormatCol(1) = TransTypeFormat.COLUMN_NAME
-                        .FormatCol(2) = TransTypeFormat.COLUMN_SSN
+                        .FormatCol(1) = TransTypeFormat.mmFormatFullName
+                        .FormatCol(2) = TransTypeFormat.mmFormatSSNUM
                     End If
                     moTrans(1) = lblPatName
                     moTrans(2) = lblPatSSN
@@ -106,7 +106,7 @@ Partial Friend Class frmAMIns
                                         & "' and payer_id = '" & msPayerID _
                                         & " ' and person_payer_id = '" & msPersonPayerID & "' "
                             moTrans(1) = txtOverridePolNbr
-                            .VarFormat(1) = TransTypeFormat.COLUMN_AMOUNT
+                            .VarFormat(1) = TransTypeFormat.mmFormatMoney
                             nError = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                             If mbMultiCopay Then
                                 cboOverridePatCopay.Text = mcTrans.Vars(1)
@@ -297,7 +297,7 @@ Partial Friend Class frmAMIns
                     moTrans(16) = cboSigSource
                     moTrans(17) = lblPayer(0) 'Mstr Payer Name
                     If geSource = SourceApplication.APP_PATIENT Then
-                        .FormatCol(17) = TransTypeFormat.COLUMN_UPPERCASE
+                        .FormatCol(17) = TransTypeFormat.mmFormatUpperCase
                     End If
                     moTrans(18) = lblPayer(1) 'Mstr Payer Nbr
                     If geSource = SourceApplication.APP_PATIENT Then
@@ -308,17 +308,17 @@ Partial Friend Class frmAMIns
                     moTrans(19) = lblPayer(2) 'Ins Type
                     .CodeListFile(19) = "ct_ins_type"
                     If geSource = SourceApplication.APP_PATIENT Then
-                        .FormatCol(19) = TransTypeFormat.COLUMN_UPPERCASE
+                        .FormatCol(19) = TransTypeFormat.mmFormatUpperCase
                     End If
                     moTrans(20) = lblPayer(3)  'Financial Class
                     .CodeListFile(20) = "ml_fin_class"
                     If geSource = SourceApplication.APP_PATIENT Then
-                        .FormatCol(20) = TransTypeFormat.COLUMN_UPPERCASE
+                        .FormatCol(20) = TransTypeFormat.mmFormatUpperCase
                     End If
                     moTrans(21) = lblPayer(4)  'Claim Type
                     .CodeListFile(21) = "ct_claim_type"
                     If geSource = SourceApplication.APP_PATIENT Then
-                        .FormatCol(21) = TransTypeFormat.COLUMN_UPPERCASE
+                        .FormatCol(21) = TransTypeFormat.mmFormatUpperCase
                     End If
                     moTrans(22) = txtBCBSPlanCode
                     moTrans(23) = txtMediGap
@@ -362,7 +362,7 @@ Partial Friend Class frmAMIns
                 End If
 
 
-                If (Trim(mcTrans.Vars(2)) = mcClaimMisc.ClaimType(ClaimTypeEnum.ngClaimsBCBS)) Then
+                If (Trim(mcTrans.Vars(2)) = mcClaimMisc.ClaimType(ClaimTypeEnum.ngClaimTypeBlueCrossBlueShield)) Then
                     lblBCBSPlanCode.Text = "BCBS Plan Code"
                 Else
                     lblBCBSPlanCode.Text = "Plan Code"
@@ -371,7 +371,7 @@ Partial Friend Class frmAMIns
                 ' txtMAID shows only for the Medicaid claim type and only when
                 ' MMClaimStateExists("KY") is true. Otherwise both controls are hidden, and
                 ' txtMAID keeps its text.
-                If (Trim(mcTrans.Vars(2)) = mcClaimMisc.ClaimType(ClaimTypeEnum.ngClaimMedicaid)) _
+                If (Trim(mcTrans.Vars(2)) = mcClaimMisc.ClaimType(ClaimTypeEnum.ngClaimTypeMedicaid)) _
                     And (MMClaimStateExists("KY")) Then
 
                     If Not txtMAID.Visible Then
@@ -528,7 +528,7 @@ Partial Friend Class frmAMIns
                                 & "bc_plan_code, medigap_id_nbr, employer_id, deductible_amt, " _
                                 & "country_id, county_id, notify_ind, verify_ind, precert_ind, kenpak_maid, email_address, " _
                                 & "copay_percent, note, tpl_code, ins_card_first_name, ins_card_middle_name, ins_card_last_name, ins_card_suffix, referral_ind, override_date_of_birth , rts_override  "
-                    .VarFormat(8) = TransTypeFormat.COLUMN_AMOUNT
+                    .VarFormat(8) = TransTypeFormat.mmFormatMoney
 
                     moTrans(1) = txtPlanName
                     moTrans(2) = txtPlanNbr
@@ -548,9 +548,9 @@ Partial Friend Class frmAMIns
                     moTrans(15) = txtContactExt
                     moTrans(16) = txtContactFax
                     moTrans(17) = txtEffDate
-                    .FormatCol(17) = TransTypeFormat.COLUMN_DATE
+                    .FormatCol(17) = TransTypeFormat.mmFormatDate
                     moTrans(18) = txtExpDate
-                    .FormatCol(18) = TransTypeFormat.COLUMN_DATE
+                    .FormatCol(18) = TransTypeFormat.mmFormatDate
                     moTrans(19) = cboSigSource
                     moTrans(20) = cboMSP
                     moTrans(21) = chkActive
@@ -559,7 +559,7 @@ Partial Friend Class frmAMIns
                     moTrans(24) = lblEmployer
                     .CodeListFile(24) = "mf_employer_mstr,name,employer_id"
                     moTrans(25) = txtDeductible
-                    .FormatCol(25) = TransTypeFormat.COLUMN_AMOUNT
+                    .FormatCol(25) = TransTypeFormat.mmFormatMoney
                     moTrans(26) = cboCountry
                     moTrans(27) = cboCounty
                     moTrans(28) = chkNotify
@@ -576,7 +576,7 @@ Partial Friend Class frmAMIns
                     moTrans(39) = txtInsCardName(3)
                     moTrans(40) = chkReferral
                     moTrans(41) = DateOfBirthOverride
-                    .FormatCol(41) = TransTypeFormat.COLUMN_DATE
+                    .FormatCol(41) = TransTypeFormat.mmFormatDate
                     moTrans(42) = chkRTSOverride
 
                 End With
@@ -660,7 +660,7 @@ Partial Friend Class frmAMIns
                     .VarColumns = "ins_type, claim_type, disp_override_pol_nbr_ind"
                     moTrans(1) = lblPayer(0)
                     If geSource = SourceApplication.APP_PATIENT Then
-                        .FormatCol(1) = TransTypeFormat.COLUMN_UPPERCASE
+                        .FormatCol(1) = TransTypeFormat.mmFormatUpperCase
                     End If
                     moTrans(2) = lblPayer(1)
                     If geSource = SourceApplication.APP_PATIENT Then
@@ -671,17 +671,17 @@ Partial Friend Class frmAMIns
                     moTrans(3) = lblPayer(2)
                     .CodeListFile(3) = "ct_ins_type"
                     If geSource = SourceApplication.APP_PATIENT Then
-                        .FormatCol(3) = TransTypeFormat.COLUMN_UPPERCASE
+                        .FormatCol(3) = TransTypeFormat.mmFormatUpperCase
                     End If
                     moTrans(4) = lblPayer(3)
                     .CodeListFile(4) = "ml_fin_class"
                     If geSource = SourceApplication.APP_PATIENT Then
-                        .FormatCol(4) = TransTypeFormat.COLUMN_UPPERCASE
+                        .FormatCol(4) = TransTypeFormat.mmFormatUpperCase
                     End If
                     moTrans(5) = lblPayer(4)
                     .CodeListFile(5) = "ct_claim_type"
                     If geSource = SourceApplication.APP_PATIENT Then
-                        .FormatCol(5) = TransTypeFormat.COLUMN_UPPERCASE
+                        .FormatCol(5) = TransTypeFormat.mmFormatUpperCase
                     End If
                     'Take the tpl_code from the payer master only when the person payer has none
                     If bTplExists = False Then
@@ -709,13 +709,13 @@ Partial Friend Class frmAMIns
                 If Not lblBCBSPlanCode.Visible Then
                     lblBCBSPlanCode.Visible = True
                 End If
-                If (Trim(mcTrans.Vars(2)) = mcClaimMisc.ClaimType(ClaimTypeEnum.ngClaimsBCBS)) Then
+                If (Trim(mcTrans.Vars(2)) = mcClaimMisc.ClaimType(ClaimTypeEnum.ngClaimTypeBlueCrossBlueShield)) Then
                     lblBCBSPlanCode.Text = "BCBS Plan Code"
                 Else
                     lblBCBSPlanCode.Text = "Plan Code"
                 End If
 
-                If (Trim(mcTrans.Vars(2)) = mcClaimMisc.ClaimType(ClaimTypeEnum.ngClaimMedicaid)) _
+                If (Trim(mcTrans.Vars(2)) = mcClaimMisc.ClaimType(ClaimTypeEnum.ngClaimTypeMedicaid)) _
                   And (MMClaimStateExists("KY")) Then
 
                     If Not txtMAID.Visible Then
@@ -804,7 +804,7 @@ Partial Friend Class frmAMIns
                         .Where = "WHERE practice_id = '" & mcMisc.PracticeID & "' and person_payer_id = '" _
                                  & msPersonPayerID & "'"
                         .VarColumns = "copay_type, copay_amt"
-                        .VarFormat(2) = TransTypeFormat.COLUMN_AMOUNT
+                        .VarFormat(2) = TransTypeFormat.mmFormatMoney
 
                         moTrans(1) = txtPracDeductible
                         moTrans(2) = chkPracNotify
@@ -885,15 +885,15 @@ Partial Friend Class frmAMIns
                     ' On every path mbMultiCopay decides whether a copay amount comes from a combo
                     ' or a text box. The loads fill the same control that the save reads.
                     If mbMultiCopay Then
-                        .AddParmVar("pi_copay_amt", cboCopay.Text, TransTypeFormat.COLUMN_AMOUNT)
+                        .AddParmVar("pi_copay_amt", cboCopay.Text, TransTypeFormat.mmFormatMoney)
                     Else
-                        .AddParmObject("pi_copay_amt", txtCoPay, TransTypeFormat.COLUMN_AMOUNT)
+                        .AddParmObject("pi_copay_amt", txtCoPay, TransTypeFormat.mmFormatMoney)
                     End If
-                    .AddParmObject("pi_deductible_amt", txtDeductible, TransTypeFormat.COLUMN_AMOUNT)
+                    .AddParmObject("pi_deductible_amt", txtDeductible, TransTypeFormat.mmFormatMoney)
                     .AddParmVar("pi_copay_type", sTemp)
                     .AddParmObject("pi_copay_percent", txtCopayPercent)
-                    .AddParmObject("pi_policy_eff_date", txtEffDate, TransTypeFormat.COLUMN_DATE)
-                    .AddParmObject("pi_policy_exp_date", txtExpDate, TransTypeFormat.COLUMN_DATE)
+                    .AddParmObject("pi_policy_eff_date", txtEffDate, TransTypeFormat.mmFormatDate)
+                    .AddParmObject("pi_policy_exp_date", txtExpDate, TransTypeFormat.mmFormatDate)
                     .AddParmObject("pi_policy_nbr", txtPolicyNbr)
                     .AddParmObject("pi_plan_nbr", txtPlanNbr)
                     .AddParmObject("pi_notify_ind", chkNotify)
@@ -916,8 +916,8 @@ Partial Friend Class frmAMIns
                     .AddParmVar("pi_prescription_cov_ind", CoverageSelected(CoverageTypes.ngCoverageTypePrescription))
                     .AddParmVar("pi_eye_cov_ind", CoverageSelected(CoverageTypes.ngCoverageTypeEye))
                     .AddParmVar("pi_workmens_comp_cov_ind", CoverageSelected(CoverageTypes.ngCoverageTypeWorkmens))
-                    .AddParmVar("pi_def_cob", -99, TransTypeFormat.COLUMN_NUMBER)
-                    .AddParmVar("pi_employer_id", msEmpID, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmVar("pi_def_cob", -99, TransTypeFormat.mmFormatInt)
+                    .AddParmVar("pi_employer_id", msEmpID, TransTypeFormat.NullIfEmpty)
                     .AddParmObject("pi_kenpak_maid", txtMAID)
                     .AddParmVar("pi_kenpak_ind", "N")
                     .AddParmVar("pi_default_payer_date", "~")
@@ -927,55 +927,55 @@ Partial Friend Class frmAMIns
                     opt_MainAddress.Checked = True
                     .AddParmObject("pi_address_line_1", txtAddress1)
                     .AddParmObject("pi_address_line_2", txtAddress2)
-                    .AddParmObject("pi_city", txtCity, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_state", cboState, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_zip", txtZip, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_country_id", cboCountry, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_county_id", cboCounty, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_city", txtCity, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_state", cboState, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_zip", txtZip, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_country_id", cboCountry, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_county_id", cboCounty, TransTypeFormat.NullIfEmpty)
                     ' pi_delete_ind carries the hidden state that IsPayerHidden returned at the
                     ' start of the save.
                     .AddParmVar("pi_delete_ind", msIsPayerHidden)
-                    .AddParmObject("pi_email_address", txtEmail, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmVar("pi_claim_type", msClaimType, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmVar("pi_ins_type", msInsType, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_note", txtNote, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_email_address", txtEmail, TransTypeFormat.NullIfEmpty)
+                    .AddParmVar("pi_claim_type", msClaimType, TransTypeFormat.NullIfEmpty)
+                    .AddParmVar("pi_ins_type", msInsType, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_note", txtNote, TransTypeFormat.NullIfEmpty)
                     .AddParmVar("pi_mstr_payer_name", msMstrPayerName)
 
                     If optPracCopayType(1).Checked Then sTemp = "1" Else sTemp = "0"
 
-                    .AddParmVar("pi_prac_copay_type", sTemp, TransTypeFormat.COLUMN_NUMBER)
+                    .AddParmVar("pi_prac_copay_type", sTemp, TransTypeFormat.mmFormatInt)
 
                     If mbMultiCopay Then
-                        .AddParmVar("pi_prac_copay_amt", cboPracCopayAmt.Text, TransTypeFormat.COLUMN_AMOUNT)
+                        .AddParmVar("pi_prac_copay_amt", cboPracCopayAmt.Text, TransTypeFormat.mmFormatMoney)
                     Else
-                        .AddParmObject("pi_prac_copay_amt", txtPracCoPay, TransTypeFormat.COLUMN_AMOUNT)
+                        .AddParmObject("pi_prac_copay_amt", txtPracCoPay, TransTypeFormat.mmFormatMoney)
                     End If
 
-                    .AddParmObject("pi_prac_deductible_amt", txtPracDeductible, TransTypeFormat.COLUMN_AMOUNT)
-                    .AddParmObject("pi_prac_copay_percent", txtPracCopayPercent, TransTypeFormat.COLUMN_NUMBER)
-                    .AddParmObject("pi_prac_notify_ind", chkPracNotify, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_prac_verify_ind", chkPracVerify, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_prac_precert_ind", chkPracPrecert, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_prac_deductible_amt", txtPracDeductible, TransTypeFormat.mmFormatMoney)
+                    .AddParmObject("pi_prac_copay_percent", txtPracCopayPercent, TransTypeFormat.mmFormatInt)
+                    .AddParmObject("pi_prac_notify_ind", chkPracNotify, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_prac_verify_ind", chkPracVerify, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_prac_precert_ind", chkPracPrecert, TransTypeFormat.NullIfEmpty)
                     .AddParmObject("pi_tpl_code", txtTPLcode)
                     .AddParmObject("pi_ins_card_first_name", txtInsCardName(0))
                     .AddParmObject("pi_ins_card_middle_name", txtInsCardName(1))
                     .AddParmObject("pi_ins_card_last_name", txtInsCardName(2))
                     .AddParmObject("pi_ins_card_suffix", txtInsCardName(3))
-                    .AddParmObject("pi_date_of_birth_override", DateOfBirthOverride, TransTypeFormat.COLUMN_DATE)
-                    .AddParmObject("pi_rts_override", chkRTSOverride, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_prac_referral_ind", chkPracReferral, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_date_of_birth_override", DateOfBirthOverride, TransTypeFormat.mmFormatDate)
+                    .AddParmObject("pi_rts_override", chkRTSOverride, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_prac_referral_ind", chkPracReferral, TransTypeFormat.NullIfEmpty)
                     .AddParmObject("pi_referral_ind", chkReferral)
 
                     'Add refund address data
                     opt_RefAddress.Checked = True
                     .AddParmObject("pi_refund_address_line1", txtAddress1)
                     .AddParmObject("pi_refund_address_line2", txtAddress2)
-                    .AddParmObject("pi_refund_city", txtCity, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_refund_state", cboState, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_refund_zip", txtZip, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_refund_country_id", cboCountry, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_refund_city", txtCity, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_refund_state", cboState, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_refund_zip", txtZip, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_refund_country_id", cboCountry, TransTypeFormat.NullIfEmpty)
 
-                    .AddParmObject("pi_refund_county_id", cboCounty, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_refund_county_id", cboCounty, TransTypeFormat.NullIfEmpty)
                 End With
                 'Update person payer record
                 nError = ProcessInsuranceError(mcMisc, mcODBC.DBExecManyTS(aTS_List, False))
@@ -1012,7 +1012,7 @@ Partial Friend Class frmAMIns
                             End If
                             .Vars(1) = sTemp
                             .Vars(2) = sCopayExempt
-                            .VarFormat(1) = TransTypeFormat.COLUMN_AMOUNT
+                            .VarFormat(1) = TransTypeFormat.mmFormatMoney
                             .Signature = -1
 
                         End With
@@ -1053,7 +1053,7 @@ Partial Friend Class frmAMIns
                             & "' AND pp.plan_nbr = '" & Trim(mcODBC.DBCheckSingleQuotes(txtPlanNbr.Text)) _
                             & "' AND pp.group_nbr = '" & Trim(mcODBC.DBCheckSingleQuotes(txtGroupNbr.Text)) _
                             & "' AND pp.person_id = p.person_id"
-                    .FormatCol(2) = TransTypeFormat.COLUMN_NAME
+                    .FormatCol(2) = TransTypeFormat.mmFormatFullName
                 End With
 
                 nError = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, sIDs, nMethod, nNbr))
@@ -1076,104 +1076,104 @@ Partial Friend Class frmAMIns
                 aTS_List(1).Init()
                 With aTS_List(1).Procedure
                     .ProcedureName = "ng_add_person_payer"
-                    .AddParmVar("pi_created_by", mcMisc.User, TransTypeFormat.COLUMN_NUMBER)
+                    .AddParmVar("pi_created_by", mcMisc.User, TransTypeFormat.mmFormatInt)
                     .AddParmVar("pi_practice_id", mcMisc.PracticeID)
                     .AddParmVar("pi_person_id", msPersonID)
                     .AddParmVar("pi_payer_id", msPayerID)
-                    .AddParmObject("pi_bc_plan_code", txtBCBSPlanCode, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_bc_plan_code", txtBCBSPlanCode, TransTypeFormat.NullIfEmpty)
                     .AddParmObject("pi_active_ind", chkActive)
                     .AddParmVar("pi_new_emp_ins_ind", "N")
                     If mbMultiCopay Then
-                        .AddParmVar("pi_copay_amt", cboCopay.Text, TransTypeFormat.COLUMN_AMOUNT)
+                        .AddParmVar("pi_copay_amt", cboCopay.Text, TransTypeFormat.mmFormatMoney)
                     Else
-                        .AddParmObject("pi_copay_amt", txtCoPay, TransTypeFormat.COLUMN_AMOUNT)
+                        .AddParmObject("pi_copay_amt", txtCoPay, TransTypeFormat.mmFormatMoney)
                     End If
-                    .AddParmObject("pi_deductible_amt", txtDeductible, TransTypeFormat.COLUMN_AMOUNT)
-                    .AddParmVar("pi_copay_type", sTemp, TransTypeFormat.COLUMN_NUMBER)
-                    .AddParmObject("pi_copay_percent", txtCopayPercent, TransTypeFormat.COLUMN_NUMBER)
-                    .AddParmObject("pi_policy_eff_date", txtEffDate, TransTypeFormat.COLUMN_DATE)
-                    .AddParmObject("pi_policy_exp_date", txtExpDate, TransTypeFormat.COLUMN_DATE)
-                    .AddParmObject("pi_policy_nbr", txtPolicyNbr, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_plan_nbr", txtPlanNbr, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_deductible_amt", txtDeductible, TransTypeFormat.mmFormatMoney)
+                    .AddParmVar("pi_copay_type", sTemp, TransTypeFormat.mmFormatInt)
+                    .AddParmObject("pi_copay_percent", txtCopayPercent, TransTypeFormat.mmFormatInt)
+                    .AddParmObject("pi_policy_eff_date", txtEffDate, TransTypeFormat.mmFormatDate)
+                    .AddParmObject("pi_policy_exp_date", txtExpDate, TransTypeFormat.mmFormatDate)
+                    .AddParmObject("pi_policy_nbr", txtPolicyNbr, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_plan_nbr", txtPlanNbr, TransTypeFormat.NullIfEmpty)
                     .AddParmObject("pi_notify_ind", chkNotify)
                     .AddParmObject("pi_verify_ind", chkVerify)
                     .AddParmObject("pi_precert_ind", chkPrecert)
-                    .AddParmObject("pi_group_name", txtGroupName, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_group_nbr", txtGroupNbr, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_contact_last_name", txtContact_Last, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_contact_first_name", txtContact_First, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_contact_middle_name", txtContact_Middle, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_contact_phone", txtContactPhone, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_contact_phone_ext", txtContactExt, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_contact_fax", txtContactFax, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_msp_reason", cboMSP, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_medigap_id_nbr", txtMediGap, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_sig_source", cboSigSource, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_payer_name", txtPlanName, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_group_name", txtGroupName, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_group_nbr", txtGroupNbr, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_contact_last_name", txtContact_Last, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_contact_first_name", txtContact_First, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_contact_middle_name", txtContact_Middle, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_contact_phone", txtContactPhone, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_contact_phone_ext", txtContactExt, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_contact_fax", txtContactFax, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_msp_reason", cboMSP, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_medigap_id_nbr", txtMediGap, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_sig_source", cboSigSource, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_payer_name", txtPlanName, TransTypeFormat.NullIfEmpty)
                     .AddParmVar("pi_medical_cov_ind", CoverageSelected(CoverageTypes.ngCoverageTypeMedical))
                     .AddParmVar("pi_dental_cov_ind", CoverageSelected(CoverageTypes.ngCoverageTypeDental))
                     .AddParmVar("pi_prescription_cov_ind", CoverageSelected(CoverageTypes.ngCoverageTypePrescription))
                     .AddParmVar("pi_eye_cov_ind", CoverageSelected(CoverageTypes.ngCoverageTypeEye))
                     .AddParmVar("pi_workmens_comp_cov_ind", CoverageSelected(CoverageTypes.ngCoverageTypeWorkmens))
-                    .AddParmVar("pi_employer_id", msEmpID, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_kenpak_maid", txtMAID, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmVar("pi_employer_id", msEmpID, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_kenpak_maid", txtMAID, TransTypeFormat.NullIfEmpty)
                     .AddParmVar("pi_kenpak_ind", "N")
-                    .AddParmVar("pi_default_payer_date", Nothing, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmVar("pi_ndex_county", Nothing, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmVar("pi_default_payer_date", Nothing, TransTypeFormat.NullIfEmpty)
+                    .AddParmVar("pi_ndex_county", Nothing, TransTypeFormat.NullIfEmpty)
 
                     'Add main address data
                     opt_MainAddress.Checked = True
                     .AddParmObject("pi_address_line_1", txtAddress1)
                     .AddParmObject("pi_address_line_2", txtAddress2)
-                    .AddParmObject("pi_city", txtCity, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_state", cboState, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_zip", txtZip, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_country_id", cboCountry, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_county_id", cboCounty, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_city", txtCity, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_state", cboState, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_zip", txtZip, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_country_id", cboCountry, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_county_id", cboCounty, TransTypeFormat.NullIfEmpty)
 
                     ' New records are always saved as not deleted.
                     .AddParmVar("pi_delete_ind", "N")
-                    .AddParmObject("pi_email_address", txtEmail, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmVar("pi_claim_type", msClaimType, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmVar("pi_ins_type", msInsType, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_note", txtNote, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_email_address", txtEmail, TransTypeFormat.NullIfEmpty)
+                    .AddParmVar("pi_claim_type", msClaimType, TransTypeFormat.NullIfEmpty)
+                    .AddParmVar("pi_ins_type", msInsType, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_note", txtNote, TransTypeFormat.NullIfEmpty)
                     .AddParmVar("pi_mstr_payer_name", msMstrPayerName)
 
                     If optPracCopayType(1).Checked Then sTemp = "1" Else sTemp = "0"
 
-                    .AddParmVar("pi_prac_copay_type", sTemp, TransTypeFormat.COLUMN_NUMBER)
+                    .AddParmVar("pi_prac_copay_type", sTemp, TransTypeFormat.mmFormatInt)
 
                     If mbMultiCopay Then
-                        .AddParmVar("pi_prac_copay_amt", cboPracCopayAmt.Text, TransTypeFormat.COLUMN_AMOUNT)
+                        .AddParmVar("pi_prac_copay_amt", cboPracCopayAmt.Text, TransTypeFormat.mmFormatMoney)
                     Else
-                        .AddParmObject("pi_prac_copay_amt", txtPracCoPay, TransTypeFormat.COLUMN_AMOUNT)
+                        .AddParmObject("pi_prac_copay_amt", txtPracCoPay, TransTypeFormat.mmFormatMoney)
                     End If
 
-                    .AddParmObject("pi_prac_deductible_amt", txtPracDeductible, TransTypeFormat.COLUMN_AMOUNT)
-                    .AddParmObject("pi_prac_copay_percent", txtPracCopayPercent, TransTypeFormat.COLUMN_NUMBER)
-                    .AddParmObject("pi_prac_notify_ind", chkPracNotify, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_prac_verify_ind", chkPracVerify, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_prac_precert_ind", chkPracPrecert, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_tpl_code", txtTPLcode, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_ins_card_first_name", txtInsCardName(0), TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_ins_card_middle_name", txtInsCardName(1), TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_ins_card_last_name", txtInsCardName(2), TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_ins_card_suffix", txtInsCardName(3), TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_date_of_birth_override", DateOfBirthOverride, TransTypeFormat.COLUMN_DATE)
-                    .AddParmObject("pi_rts_override", chkRTSOverride, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_prac_referral_ind", chkPracReferral, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_prac_deductible_amt", txtPracDeductible, TransTypeFormat.mmFormatMoney)
+                    .AddParmObject("pi_prac_copay_percent", txtPracCopayPercent, TransTypeFormat.mmFormatInt)
+                    .AddParmObject("pi_prac_notify_ind", chkPracNotify, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_prac_verify_ind", chkPracVerify, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_prac_precert_ind", chkPracPrecert, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_tpl_code", txtTPLcode, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_ins_card_first_name", txtInsCardName(0), TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_ins_card_middle_name", txtInsCardName(1), TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_ins_card_last_name", txtInsCardName(2), TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_ins_card_suffix", txtInsCardName(3), TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_date_of_birth_override", DateOfBirthOverride, TransTypeFormat.mmFormatDate)
+                    .AddParmObject("pi_rts_override", chkRTSOverride, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_prac_referral_ind", chkPracReferral, TransTypeFormat.NullIfEmpty)
                     .AddParmObject("pi_referral_ind", chkReferral)
 
                     'Add refund address data
                     opt_RefAddress.Checked = True
                     .AddParmObject("pi_refund_address_line1", txtAddress1)
                     .AddParmObject("pi_refund_address_line2", txtAddress2)
-                    .AddParmObject("pi_refund_city", txtCity, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_refund_state", cboState, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_refund_zip", txtZip, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
-                    .AddParmObject("pi_refund_country_id", cboCountry, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_refund_city", txtCity, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_refund_state", cboState, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_refund_zip", txtZip, TransTypeFormat.NullIfEmpty)
+                    .AddParmObject("pi_refund_country_id", cboCountry, TransTypeFormat.NullIfEmpty)
 
-                    .AddParmObject("pi_refund_county_id", cboCounty, TransTypeFormat.COLUMN_NULL_IF_EMPTY)
+                    .AddParmObject("pi_refund_county_id", cboCounty, TransTypeFormat.NullIfEmpty)
                 End With
                 'Insert new person payer record
                 nError = ProcessInsuranceError(mcMisc, mcODBC.DBExecManyTS(aTS_List, False))
@@ -1267,14 +1267,14 @@ Partial Friend Class frmAMIns
                                 "um1.first_name, um1.mi, um1.last_name, ppic.create_timestamp, " &
                                 "um2.first_name, um2.mi, um2.last_name"
 
-                    .FormatCol(1) = TransTypeFormat.COLUMN_UPPERCASE
-                    .FormatCol(2) = TransTypeFormat.COLUMN_UPPERCASE
-                    .FormatCol(3) = TransTypeFormat.COLUMN_UPPERCASE
-                    .FormatCol(4) = TransTypeFormat.COLUMN_NUMBER
-                    .FormatCol(6) = TransTypeFormat.COLUMN_DATETIME
-                    .FormatCol(7) = TransTypeFormat.COLUMN_NAME
-                    .FormatCol(8) = TransTypeFormat.COLUMN_DATETIME
-                    .FormatCol(9) = TransTypeFormat.COLUMN_NAME
+                    .FormatCol(1) = TransTypeFormat.mmFormatUpperCase
+                    .FormatCol(2) = TransTypeFormat.mmFormatUpperCase
+                    .FormatCol(3) = TransTypeFormat.mmFormatUpperCase
+                    .FormatCol(4) = TransTypeFormat.mmFormatInt
+                    .FormatCol(6) = TransTypeFormat.MMFormatDateTime
+                    .FormatCol(7) = TransTypeFormat.mmFormatFullName
+                    .FormatCol(8) = TransTypeFormat.MMFormatDateTime
+                    .FormatCol(9) = TransTypeFormat.mmFormatFullName
                     .OrderBy = "order by seq_nbr"
                 End With
                 ' DBTransMulti fills the list directly, and column 0 of each row is the
@@ -1298,8 +1298,8 @@ Partial Friend Class frmAMIns
                     ' The three '' columns reserve list cells 6, 7 and 8, which the loop below
                     ' fills for each row.
                     .Columns = "auth_code_id, start_date, end_date, auth_code, referral_nbr, encounters, '', '', '',description"
-                    .FormatCol(2) = TransTypeFormat.COLUMN_DATE
-                    .FormatCol(3) = TransTypeFormat.COLUMN_DATE
+                    .FormatCol(2) = TransTypeFormat.mmFormatDate
+                    .FormatCol(3) = TransTypeFormat.mmFormatDate
                     .FormatCol(6) = TransTypeFormat.COLUMN_ENCOUNTERS
                     .OrderBy = "order by start_date, end_date"
                 End With
@@ -1383,8 +1383,8 @@ Partial Friend Class frmAMIns
                                 & "person_id = '" & msPatientPersonID & "' and person_payer_id = '" _
                                 & msPersonPayerID & "' and referral_ind = 'Y'"
                     .Columns = "auth_code_id, start_date, end_date, auth_code, referral_nbr, encounters, '', '', '',description"
-                    .FormatCol(2) = TransTypeFormat.COLUMN_DATE
-                    .FormatCol(3) = TransTypeFormat.COLUMN_DATE
+                    .FormatCol(2) = TransTypeFormat.mmFormatDate
+                    .FormatCol(3) = TransTypeFormat.mmFormatDate
                     .FormatCol(6) = TransTypeFormat.COLUMN_ENCOUNTERS
                     .OrderBy = "order by start_date, end_date"
                 End With
@@ -1466,11 +1466,11 @@ Partial Friend Class frmAMIns
                                 & " t.person_payer_id = '" _
                                 & msPersonPayerID & "' and t.submit_number = r.response_id and " _
                                 & " u.user_id = t.created_by"
-                    .FormatCol(2) = TransTypeFormat.COLUMN_DATETIME
-                    .FormatCol(5) = TransTypeFormat.COLUMN_NAME
-                    .FormatCol(7) = TransTypeFormat.COLUMN_NAME
-                    .FormatCol(8) = TransTypeFormat.COLUMN_NAME
-                    .FormatCol(12) = TransTypeFormat.COLUMN_NAME
+                    .FormatCol(2) = TransTypeFormat.MMFormatDateTime
+                    .FormatCol(5) = TransTypeFormat.mmFormatFullName
+                    .FormatCol(7) = TransTypeFormat.mmFormatFullName
+                    .FormatCol(8) = TransTypeFormat.mmFormatFullName
+                    .FormatCol(12) = TransTypeFormat.mmFormatFullName
                     .CodeListFile(3) = "ct_elig_ref_inq_type"
                     .CodeListFile(4) = "ct_elig_ref_status"
                     .OrderBy = "order by r.create_timestamp DESC"
@@ -1531,7 +1531,7 @@ Partial Friend Class frmAMIns
                     .Where = "where t.person_id = '" & msPatientPersonID & "' and t.payer_id = '" & msPayerID & "' and " & " t.person_payer_id = '" & msPersonPayerID & "' "
 
                     .OrderBy = "order by t.create_timestamp DESC"
-                    .FormatCol(2) = TransTypeFormat.COLUMN_DATETIME
+                    .FormatCol(2) = TransTypeFormat.MMFormatDateTime
                 End With
                 nError = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, aEligData, nMethod, nElibCnt))
 
@@ -1618,16 +1618,16 @@ Partial Friend Class frmAMIns
                     .Where = "where t.person_id = '" & msPatientPersonID & "' and t.payer_id = '" & msPayerID & "' and " & " t.person_payer_id = '" & msPersonPayerID & "' "
 
                     .OrderBy = "order by t.create_timestamp DESC"
-                    .FormatCol(2) = TransTypeFormat.COLUMN_DATETIME
-                    .FormatCol(5) = TransTypeFormat.COLUMN_DATE
-                    .FormatCol(6) = TransTypeFormat.COLUMN_AMOUNT
-                    .FormatCol(7) = TransTypeFormat.COLUMN_AMOUNT
-                    .FormatCol(8) = TransTypeFormat.COLUMN_AMOUNT
-                    .FormatCol(9) = TransTypeFormat.COLUMN_AMOUNT
-                    .FormatCol(10) = TransTypeFormat.COLUMN_AMOUNT
-                    .FormatCol(11) = TransTypeFormat.COLUMN_AMOUNT
-                    .FormatCol(13) = TransTypeFormat.COLUMN_AMOUNT
-                    .FormatCol(14) = TransTypeFormat.COLUMN_AMOUNT
+                    .FormatCol(2) = TransTypeFormat.MMFormatDateTime
+                    .FormatCol(5) = TransTypeFormat.mmFormatDate
+                    .FormatCol(6) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(7) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(8) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(9) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(10) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(11) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(13) = TransTypeFormat.mmFormatMoney
+                    .FormatCol(14) = TransTypeFormat.mmFormatMoney
                 End With
                 nError = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, aFinData, nMethod, nFinCnt))
                 ' The list is cleared before the loop, so with no financial rows the list is left

@@ -239,7 +239,7 @@ Partial Friend Class frmAMIns
             .Columns = "first_name,middle_name,last_name"
             ' Single quotes are doubled so the id stays inside the SQL string literal.
             .Where = "where person_id = '" & Replace(msPatientPersonID, "'", "''") & "'"
-            .FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.FullName
+            .FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.mmFormatFullName
         End With
 
         lRetVal = mcMisc.Process(mcODBC.DBLoadArray(lODBCTransType, laDataArray, lRetMsg, lCount))
@@ -279,7 +279,7 @@ Partial Friend Class frmAMIns
                 ' Saved with two decimals and no thousands separator, e.g. 25 gives "25.00".
                 lsValue = IIf(mbMultiCopay, VB6.Format(cboOverridePatCopay.CtlText, "#####.00"), VB6.Format(txtOverridePatCopay.Text, "#####.00"))
                 .Vars(1) = lsValue
-                .VarFormat(1) = Epm.Components.Odbc.TransTypeFormat.Number
+                .VarFormat(1) = Epm.Components.Odbc.TransTypeFormat.mmFormatInt
                 .Signature = -1
             End With
 
@@ -304,7 +304,7 @@ Partial Friend Class frmAMIns
                     .Vars(4) = msPersonPayerID
                     lsValue = IIf(mbMultiCopay, VB6.Format(cboOverridePatCopay.CtlText, "#####.00"), VB6.Format(txtOverridePatCopay.Text, "#####.00"))
                     .Vars(5) = lsValue
-                    .VarFormat(5) = Epm.Components.Odbc.TransTypeFormat.Number
+                    .VarFormat(5) = Epm.Components.Odbc.TransTypeFormat.mmFormatInt
                     .Signature = -2
                 End With
 

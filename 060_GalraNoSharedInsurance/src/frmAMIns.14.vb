@@ -381,7 +381,7 @@ MoveInsCardErr:
         ReDim sResult(0)
 
         For iID = 0 To mclstInsCards.ListCount - 1
-            sInsCardID = mcODBC.DBFormat(mclstInsCards.TextMatrix(iID, 0))
+            sInsCardID = mcODBC.DBFormat(mclstInsCards.TextMatrix(iID, 0), TransTypeFormat.mmFormatText)
 
             ' The update array is filled from index 1; slot 0 stays unused.
             ReDim Preserve sResult(iID + 1)
@@ -576,7 +576,7 @@ LoadCoPaysErr:
         objSysForm = New MITAREXSystemForms(mcMisc, mcODBC, mcSecurity, mcPlaybook, mcEventSettings, SourceApplication.FromPE)
         With objSysForm
             .DisplayForm = .ModeCoPay
-            .CoPayMode = SystemFormsCoPayMode.Add
+            .CoPayMode = SystemFormsCoPayMode.ngSysFormNewInsMaintCoPay
             .PersonPayerID = msPersonPayerID
             .PayerCoPayID = vbNullString
             .Go()
@@ -616,7 +616,7 @@ NewCoPayErr:
         objSysForm = New MITAREXSystemForms(mcMisc, mcODBC, mcSecurity, mcPlaybook, mcEventSettings, SourceApplication.FromPE)
         With objSysForm
             .DisplayForm = .ModeCoPay
-            .CoPayMode = SystemFormsCoPayMode.Edit
+            .CoPayMode = SystemFormsCoPayMode.ngSysFormOpenInsMaintCoPay
             .PersonPayerID = msPersonPayerID
             .PersonPayerCoPayID = mclstCoPays.TextMatrix(mclstCoPays.ListIndex, 0)
             .PayerCoPayID = mclstCoPays.TextMatrix(mclstCoPays.ListIndex, 2)
@@ -694,11 +694,11 @@ MMShowMCEligRefErr:
 			Select Case sMode
 				
 				Case "E"
-					.Mode = EligRefSearchType.ngSearchPriorEligRef
+					.Mode = EligRefSearchType.ngEligRefEligibility
 				Case "N"
-					.Mode = EligRefSearchType.ngSearchNewEligRef
+					.Mode = EligRefSearchType.ngEligRefNewReferral
 				Case "H"
-					.Mode = EligRefSearchType.ngHistoryEligRef
+					.Mode = EligRefSearchType.ngEligRefViewReferral
 			End Select
 			.Go()
 		End With

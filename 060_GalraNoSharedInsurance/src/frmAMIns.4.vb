@@ -35,7 +35,7 @@ Partial Friend Class frmAMIns
 	Private Sub PopulateCoverageCombo()
 		' Without the eligibility license the picker and its caption are hidden instead of filled,
 		' so CoverageSelected then always returns "N".
-		If mcLicense.ValidateLicense(GalraNo.[Shared].Licensing.License.Product.ngEligibility) Then
+		If mcLicense.ValidateLicense(GalraNo.[Shared].Licensing.License.Product.Rts) Then
 			With cboCoverage
 				.Clear()
 				.ListItems.Add(-1, Nothing, "Dental", Nothing, Nothing, 0, False, True, CStr(CoverageTypes.ngCoverageTypeDental), Nothing)
@@ -527,7 +527,7 @@ ErrorHandler:
 			' from column 2. The descending image is placed on ColNum.
 			If vReset Then
 				.ColumnPicture(f) = Nothing
-				.SortDependents(-1, mclstElig.SortColumn(2), ListBoxSort.ngeSortDecreasing, False, "")
+				.SortDependents(-1, mclstElig.SortColumn(2), ListBoxSort.sortDescending, False, "")
 				.ColumnPicture(ColNum) = pSortDesc
 				f = ColNum
 			Else
@@ -536,13 +536,13 @@ ErrorHandler:
 					' Clicking the column that is already ascending switches it to descending. f
 					' is left alone because the image stays on the same column.
 					If .ColumnPicture(ColNum).Equals(pSortAsc) Then
-						.SortDependents(-1, mclstElig.SortColumn(ColNum), ListBoxSort.ngeSortDecreasing, False, "")
+						.SortDependents(-1, mclstElig.SortColumn(ColNum), ListBoxSort.sortDescending, False, "")
 						.ColumnPicture(ColNum) = pSortDesc
 					Else
 						' Any other click clears the previous column's image and sorts the new
 						' column ascending.
 						.ColumnPicture(f) = Nothing
-						.SortDependents(-1, mclstElig.SortColumn(ColNum), ListBoxSort.ngeSortIncreasing, False, "")
+						.SortDependents(-1, mclstElig.SortColumn(ColNum), ListBoxSort.sortAscending, False, "")
 						.ColumnPicture(ColNum) = pSortAsc
 						f = ColNum
 					End If

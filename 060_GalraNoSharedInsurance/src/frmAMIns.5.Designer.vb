@@ -676,7 +676,7 @@ Partial Class frmAMIns
         Me.cboOverridePatCopay.BulkUpdate = False
         Me.cboOverridePatCopay.CalledFromTasking = False
         Me.cboOverridePatCopay.CheckList = False
-        Me.cboOverridePatCopay.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDown
+        Me.cboOverridePatCopay.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownCombo
         Me.cboOverridePatCopay.GrandeItemList = False
         Me.cboOverridePatCopay.Indented = False
         Me.cboOverridePatCopay.Location = New System.Drawing.Point(411, 369)
@@ -694,7 +694,7 @@ Partial Class frmAMIns
         Me.cboEncounterCopayAmt.BulkUpdate = False
         Me.cboEncounterCopayAmt.CalledFromTasking = False
         Me.cboEncounterCopayAmt.CheckList = False
-        Me.cboEncounterCopayAmt.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDown
+        Me.cboEncounterCopayAmt.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownCombo
         Me.cboEncounterCopayAmt.GrandeItemList = False
         Me.cboEncounterCopayAmt.Indented = False
         Me.cboEncounterCopayAmt.Location = New System.Drawing.Point(323, 372)
@@ -712,7 +712,7 @@ Partial Class frmAMIns
         Me.cboCopay.BulkUpdate = False
         Me.cboCopay.CalledFromTasking = False
         Me.cboCopay.CheckList = False
-        Me.cboCopay.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDown
+        Me.cboCopay.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownCombo
         Me.cboCopay.GrandeItemList = False
         Me.cboCopay.Indented = False
         Me.cboCopay.Location = New System.Drawing.Point(385, 263)

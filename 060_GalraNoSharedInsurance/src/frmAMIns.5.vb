@@ -49,10 +49,10 @@ Partial Friend Class frmAMIns
 
 		With mvPopupMenu
 
-			.AddItem("&Open...", mePopupMenuItemEnabled.MnuPlain, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), mcSecurity.CheckOperation(PermPosOperation.CanViewEligibilityRefferal))
+			.AddItem("&Open...", 0, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), mcSecurity.CheckOperation(PermPosOperation.CanViewEligibilityRefferal))
 			.AddItem(.mmSeparator)
 
-			.AddItem("&Resubmit...", mePopupMenuItemEnabled.MnuPlain, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), True)
+			.AddItem("&Resubmit...", 0, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), True)
 
 			' Item 3 is Resubmit. Positions count the separators, so the items are 1 Open, 3
 			' Resubmit, 5 Eligibility Inquiry, 6 New Referral and 7 Referral History; the Case
@@ -68,9 +68,9 @@ Partial Friend Class frmAMIns
 
             .AddItem(.mmSeparator)
 
-            .AddItem("Eligibility Inquiry...", mePopupMenuItemEnabled.MnuPlain, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), mcSecurity.CheckOperation(PermPosOperation.EligibilityInquiry))
-            .AddItem("New Referral...", mePopupMenuItemEnabled.MnuPlain, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), mcSecurity.CheckOperation(PermPosOperation.AllowAddData))
-            .AddItem("Referral History...", mePopupMenuItemEnabled.MnuPlain, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), mcSecurity.CheckOperation(PermPosOperation.AllowDeleteData))
+            .AddItem("Eligibility Inquiry...", 0, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), mcSecurity.CheckOperation(PermPosOperation.EligibilityInquiry))
+            .AddItem("New Referral...", 0, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), mcSecurity.CheckOperation(PermPosOperation.AllowAddData))
+            .AddItem("Referral History...", 0, CBool(mcODBC.GetPracticePref(PreferenceKeyID.claimcommentaryrewriteind, False)), mcSecurity.CheckOperation(PermPosOperation.AllowDeleteData))
             ' This runs after the type-based enabling above, so an empty list always leaves Open
             ' and Resubmit disabled, whatever the row type would allow.
             If (mclstElig.ListCount <= 0) Then
@@ -139,11 +139,11 @@ ProcDone:
 		Dim iChoice As Short
 
 		With mvPopupMenu
-			.AddItem("New Insurance Card...", mePopupMenuItemEnabled.MnuPlain)
+			.AddItem("New Insurance Card...", 0)
 			' Open and Delete need at least one card row. DeleteInsCard is given the current
 			' ListIndex as its row.
-			.AddItem("Open Insurance Card...", mePopupMenuItemEnabled.MnuPlain, True, (mclstInsCards.ListCount > 0))
-			.AddItem("Delete Card", mePopupMenuItemEnabled.MnuPlain, True, (mclstInsCards.ListCount > 0))
+			.AddItem("Open Insurance Card...", 0, True, (mclstInsCards.ListCount > 0))
+			.AddItem("Delete Card", 0, True, (mclstInsCards.ListCount > 0))
 			.Refresh()
 		End With
 
@@ -174,7 +174,7 @@ ProcDone:
         'UPGRADE WARNING: Dim iResult was upgraded to iResult_Renamed and is now fully qualified. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
         Dim iResult_Renamed As Short
 
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.midInsUpdate, "Loading Scanning Module")
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusUser, "Loading Scanning Module")
         Cursor.Current = Cursors.WaitCursor
 
         ' Error trapping starts here, so the status message and wait cursor above are not covered
@@ -199,10 +199,10 @@ ProcDone:
         With cMITAREXScanner
             .PatientName = lblPatName.Text
             .Description = msImageDesc
-            .ScanningMode = ScanningModes.modeText
+            .ScanningMode = ScanningModes.ngModeInsCard
             .IsDuplexEnabled = True
 
-            mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.midNoMessage, vbNullString)
+            mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
             iResult_Renamed = .Scan()
 
             ' Only a result of 1 is treated as a completed scan. Any other value writes nothing.
@@ -275,16 +275,16 @@ ProcError:
 
         If bInUse Then GoTo ProcDone
 
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.midInsUpdate, "Loading Scanning Module")
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusUser, "Loading Scanning Module")
         Cursor.Current = Cursors.WaitCursor
         bInUse = True
 
         ' Images are fetched from the database when an ID exists but no local file path has been
         ' cached for it yet.
         If (Len(msImage1ID) > 0 And msImage1 = vbNullString) Or (Len(msImage2ID) > 0 And msImage2 = vbNullString) Then
-            mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.midInsUpdate, "Reading the images from the database")
+            mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusUser, "Reading the images from the database")
             ShowInsCard(CShort(mclstInsCards.ListIndex))
-            mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.midNoMessage, vbNullString)
+            mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
         End If
 
         On Error GoTo ProcError
@@ -317,10 +317,10 @@ ProcError:
             .ImageID1 = msImage1ID
             .ImageID2 = msImage2ID
             .Description = msImageDesc
-            .ScanningMode = ScanningModes.modeText
+            .ScanningMode = ScanningModes.ngModeInsCard
             .IsDuplexEnabled = True
 
-            mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.midNoMessage, vbNullString)
+            mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
             iResult_Renamed = .Scan()
 
             ' ShowInsCard reloads msImage1ID and msImage2ID from the selected row. This happens
@@ -365,7 +365,7 @@ ProcError:
             End If
         End With
 
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.midNoMessage, vbNullString)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
 
         If iResult_Renamed = 1 Then
             mbImageDirty = True
@@ -391,7 +391,7 @@ ProcError:
 
 ProcDone:
         cMITAREXScanner = Nothing
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.midNoMessage, vbNullString)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
         Cursor.Current = Cursors.Default
 
         cmdOK.Enabled = True
@@ -505,7 +505,7 @@ ProcError:
         cMITAREXScanner = New MITAREXScanner(mcMisc, mcODBC)
 
         With cMITAREXScanner
-            .ScanningMode = ScanningModes.modeText
+            .ScanningMode = ScanningModes.ngModeInsCard
             .PersonPayerID = msPersonPayerID
             .InsuranceCardID = mclstInsCards.TextMatrix(iIndex, 0)
             .ImageID1 = msImage1ID
@@ -533,7 +533,7 @@ ProcError:
 	
 	Private Sub ClipTextLabel()
 
-        If geSource = Epm.Components.Misc.SourceApplication.AppScheduler Then
+        If geSource = Epm.Components.Misc.SourceApplication.ngSchedule Then
             ' Only the scheduler shows this label. The practice's patient ID caption is clipped to
             ' fit the label and then followed by a colon.
             lblLabel(31).Text = CStr(mcMisc.ClipText(CStr(mcODBC.GetPracticePref(PreferenceKeyID.patientidlabel, True)), lblLabel(31))) & ":"

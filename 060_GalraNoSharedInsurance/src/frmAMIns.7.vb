@@ -42,8 +42,8 @@ Partial Class frmAMIns
 		With mcEventSettings
 
 			' Phone and fax use a masked keypress rule, while the extension accepts digits only.
-			.UseObject(txtContactPhone, EventSettings.EventAction.KeypressMask, Nothing)
-			.UseObject(txtContactFax, EventSettings.EventAction.KeypressMask, Nothing)
+			.UseObject(txtContactPhone, EventSettings.EventAction.ngEALoadPhone, Nothing)
+			.UseObject(txtContactFax, EventSettings.EventAction.ngEALoadPhone, Nothing)
 			.UseObject(txtContactExt, EventSettings.EventAction.Numeric, Nothing)
 
 		End With
@@ -138,7 +138,7 @@ Partial Class frmAMIns
 	End Sub
 	Private Sub cboCountry_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 		With mcEventSettings
-			.UseObject(cboCountry, EventSettings.EventAction.ClickFollowUpList, Nothing)
+			.UseObject(cboCountry, EventSettings.EventAction.ngEAClickCombo, Nothing)
 		End With
 
 		mbDirty = True
@@ -154,7 +154,7 @@ Partial Class frmAMIns
 	Private Sub cboCountry_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
 			With mcEventSettings
-				.UseObject(cboCountry, EventSettings.EventAction.KeydownFollowUpList, Nothing)
+				.UseObject(cboCountry, EventSettings.EventAction.ngEADownArrowCombo, Nothing)
 			End With
 		End If
 	End Sub
@@ -169,7 +169,7 @@ Partial Class frmAMIns
 		'ending of code changes
 		Dim txt As String = cboCountry.CtlText
 		With mcEventSettings
-			.UseObject(cboCountry, EventSettings.EventAction.LostFocusFollowUpList, "ml_country")
+			.UseObject(cboCountry, EventSettings.EventAction.ngEALostFocusStateCombo, "ml_country")
 		End With
 
 		' Empty text skips the lookup.
@@ -186,7 +186,7 @@ Partial Class frmAMIns
 	End Sub
 	Private Sub cboCounty_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 		With mcEventSettings
-			.UseObject(cboCounty, EventSettings.EventAction.ClickFollowUpList, Nothing)
+			.UseObject(cboCounty, EventSettings.EventAction.ngEAClickCombo, Nothing)
 		End With
 
 		mbDirty = True
@@ -199,7 +199,7 @@ Partial Class frmAMIns
 	Private Sub cboCounty_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
 			With mcEventSettings
-				.UseObject(cboCounty, EventSettings.EventAction.KeydownFollowUpList, Nothing)
+				.UseObject(cboCounty, EventSettings.EventAction.ngEADownArrowCombo, Nothing)
 			End With
 		End If
 	End Sub
@@ -212,7 +212,7 @@ Partial Class frmAMIns
 		'ending of code changes
 		Dim txt As String = cboCounty.CtlText
 		With mcEventSettings
-			.UseObject(cboCounty, EventSettings.EventAction.LostFocusFollowUpList, "ml_county")
+			.UseObject(cboCounty, EventSettings.EventAction.ngEALostFocusStateCombo, "ml_county")
 		End With
 
 		If txt <> vbNullString Then
@@ -231,7 +231,7 @@ Partial Class frmAMIns
 	End Sub
 	Private Sub cboMSP_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboMSP.ClickEvent
 		With mcEventSettings
-			.UseObject(cboMSP, EventSettings.EventAction.ClickFollowUpList, Nothing)
+			.UseObject(cboMSP, EventSettings.EventAction.ngEAClickCombo, Nothing)
 		End With
 
 		mbDirty = True
@@ -244,7 +244,7 @@ Partial Class frmAMIns
 	Private Sub cboMSP_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboMSP.KeyDownEvent
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
 			With mcEventSettings
-				.UseObject(cboMSP, EventSettings.EventAction.KeydownFollowUpList, Nothing)
+				.UseObject(cboMSP, EventSettings.EventAction.ngEADownArrowCombo, Nothing)
 			End With
 		End If
 	End Sub
@@ -263,7 +263,7 @@ Partial Class frmAMIns
 	End Sub
 	Private Sub cboPracCopayAmt_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboPracCopayAmt.ClickEvent
 		With mcEventSettings
-			.UseObject(cboPracCopayAmt, EventSettings.EventAction.ClickFollowUpList, Nothing)
+			.UseObject(cboPracCopayAmt, EventSettings.EventAction.ngEAClickCombo, Nothing)
 		End With
 
 		mbDirty = True
@@ -278,7 +278,7 @@ Partial Class frmAMIns
 
 			Case System.Windows.Forms.Keys.Down
 				With mcEventSettings
-					.UseObject(cboPracCopayAmt, EventSettings.EventAction.KeydownFollowUpList, Nothing)
+					.UseObject(cboPracCopayAmt, EventSettings.EventAction.ngEADownArrowCombo, Nothing)
 				End With
 			' Digits from either keyboard row and the period are allowed only while the text is
 			' under 12 characters. Backspace and Delete still pass at 12, so the user can shorten
@@ -318,7 +318,7 @@ Partial Class frmAMIns
 	End Sub
 	Private Sub cboCopay_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboCopay.ClickEvent
 		With mcEventSettings
-			.UseObject(cboCopay, EventSettings.EventAction.ClickFollowUpList, Nothing)
+			.UseObject(cboCopay, EventSettings.EventAction.ngEAClickCombo, Nothing)
 		End With
 
 		mbDirty = True
@@ -333,7 +333,7 @@ Partial Class frmAMIns
 
 			Case System.Windows.Forms.Keys.Down
 				With mcEventSettings
-					.UseObject(cboCopay, EventSettings.EventAction.KeydownFollowUpList, Nothing)
+					.UseObject(cboCopay, EventSettings.EventAction.ngEADownArrowCombo, Nothing)
 				End With
 
 			' Same 12-character cap and key filter as cboPracCopayAmt.
@@ -370,7 +370,7 @@ Partial Class frmAMIns
 	End Sub
 	Private Sub cboOverridePatCopay_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboOverridePatCopay.ClickEvent
 		With mcEventSettings
-			.UseObject(cboOverridePatCopay, EventSettings.EventAction.ClickFollowUpList, Nothing)
+			.UseObject(cboOverridePatCopay, EventSettings.EventAction.ngEAClickCombo, Nothing)
 		End With
 
 		mbDirty = True

@@ -15,7 +15,7 @@ Partial Friend Class frmAMIns
         Dim Shift As Short = eventArgs.KeyData \ &H10000
         Select Case KeyCode
             Case Keys.Down
-                mcEventSettings.UseObject(cboOverridePatCopay, EventAction.eventOnDropDown)
+                mcEventSettings.UseObject(cboOverridePatCopay, EventAction.ngEADownArrowCombo)
             Case Keys.D0, Keys.D1, Keys.D2, Keys.D3, Keys.D4, Keys.D5, Keys.D6, Keys.D7, Keys.D8, Keys.D9, Keys.NumPad0, Keys.NumPad1, Keys.NumPad2, _
             Keys.NumPad3, Keys.NumPad4, Keys.NumPad5, Keys.NumPad6, Keys.NumPad7, Keys.NumPad8, Keys.NumPad9
                 ' Digits are refused once the text reaches 12 characters. The count includes any
@@ -63,7 +63,7 @@ Partial Friend Class frmAMIns
     End Sub
 
     Private Sub cboEncounterCopayAmt_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboEncounterCopayAmt.ClickEvent
-        mcEventSettings.UseObject(cboEncounterCopayAmt, EventAction.eventCustomizationImplemented)
+        mcEventSettings.UseObject(cboEncounterCopayAmt, EventAction.ngEAClickCombo)
         mbDirty = True
     End Sub
 
@@ -76,7 +76,7 @@ Partial Friend Class frmAMIns
         Dim Shift As Short = eventArgs.KeyData \ &H10000
         Select Case KeyCode
             Case Keys.Down
-                mcEventSettings.UseObject(cboEncounterCopayAmt, EventAction.eventOnDropDown)
+                mcEventSettings.UseObject(cboEncounterCopayAmt, EventAction.ngEADownArrowCombo)
             Case Keys.D0, Keys.D1, Keys.D2, Keys.D3, Keys.D4, Keys.D5, Keys.D6, Keys.D7, Keys.D8, Keys.D9, Keys.NumPad0, Keys.NumPad1, Keys.NumPad2, _
             Keys.NumPad3, Keys.NumPad4, Keys.NumPad5, Keys.NumPad6, Keys.NumPad7, Keys.NumPad8, Keys.NumPad9
                 If Len(cboEncounterCopayAmt.[Text]) = 12 Then
@@ -111,7 +111,7 @@ Partial Friend Class frmAMIns
     End Sub
 
     Private Sub cboSigSource_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboSigSource.ClickEvent
-        mcEventSettings.UseObject(cboSigSource, EventAction.eventCustomizationImplemented)
+        mcEventSettings.UseObject(cboSigSource, EventAction.ngEAClickCombo)
         mbDirty = True
     End Sub
 
@@ -122,7 +122,7 @@ Partial Friend Class frmAMIns
     Private Sub cboSigSource_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboSigSource.KeyDownEvent
         ' 40 is the Down arrow key code.
         If eventArgs.KeyCode = 40 Then
-            mcEventSettings.UseObject(cboSigSource, EventAction.eventOnDropDown)
+            mcEventSettings.UseObject(cboSigSource, EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
@@ -138,7 +138,7 @@ Partial Friend Class frmAMIns
     End Sub
 
     Private Sub cboState_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
-        mcEventSettings.UseObject(cboState, EventAction.eventCustomizationImplemented)
+        mcEventSettings.UseObject(cboState, EventAction.ngEAClickCombo)
         mbDirty = True
     End Sub
 
@@ -148,13 +148,13 @@ Partial Friend Class frmAMIns
 
     Private Sub cboState_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
         If eventArgs.KeyCode = 40 Then
-            mcEventSettings.UseObject(cboState, EventAction.eventOnDropDown)
+            mcEventSettings.UseObject(cboState, EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
     Private Sub cboState_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         cboState_ClickEvent(cboState, New System.EventArgs())
-        mcEventSettings.UseObject(cboState, EventAction.eventCloseup, "ct_state")
+        mcEventSettings.UseObject(cboState, EventAction.ngEALostFocusStateCombo, "ct_state")
     End Sub
 
     Private Sub chkCopayExempt_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkCopayExempt.CheckStateChanged
@@ -299,7 +299,7 @@ Partial Friend Class frmAMIns
 			' The Using block disposes the lookup form, even after it has been closed below.
 			Using frmEmployerLookup As frmEmployerLookup = New frmEmployerLookup(mcMisc, mcODBC, mcEventSettings, mcPlaybook, mcSecurity, mcLicense, mcSigEvents)
 				With frmEmployerLookup
-					.Mode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ByName
+					.Mode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchLookup
 					.Go()
 					msEmpStat = .EmployerStatus
 					' Only status 3011 takes the chosen employer. Any other status keeps the
@@ -436,7 +436,7 @@ Partial Friend Class frmAMIns
     ''' </summary>
     Private Sub ReloadPayerMaint()
         mbFormLoading = True
-        If mcPlaybook IsNot Nothing Then mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.eFormName, vbNullString)
+        If mcPlaybook IsNot Nothing Then mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.mmStatusLoadingForm, vbNullString)
         InitControls()
         CheckEncounterCopay()
         FormatEncounterCopay()
@@ -454,7 +454,7 @@ Partial Friend Class frmAMIns
         ' values.
         ValidateData(False)
         RearrangeControls()
-		If mcPlaybook IsNot Nothing Then mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.eClearStatus, vbNullString)
+		If mcPlaybook IsNot Nothing Then mcPlaybook.MMStatusMsg(Playbook.StatusMsgCalls.mmStatusReady, vbNullString)
 		' The flag is cleared last, so user clicks on chkPrimary take effect again.
 		mbFormLoading = False
 	End Sub

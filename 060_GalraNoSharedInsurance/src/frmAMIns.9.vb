@@ -243,7 +243,7 @@ Partial Friend Class frmAMIns
         msStatus = 3011
 
         'Get the playbook status and perform the update
-        If geSource = SourceApplication.ngSourceScheduling AndAlso msPersonPayerID <> vbNullString Then
+        If geSource = SourceApplication.ngSchedule AndAlso msPersonPayerID <> vbNullString Then
             mcPlaybook.MMPostMessage(QBCalls.ngMMScheduleInsCardUpdate, Nothing, New Object() {msPersonPayerID})
         End If
 
@@ -349,7 +349,7 @@ ErrHandler:
             .OrderBy = "order by payer_name, address_line_1"
             ' Column 7 is contact_phone in the column list above. Reordering the columns requires
             ' changing this index.
-            .FormatCol(7) = TransTypeFormat.ngPhoneField
+            .FormatCol(7) = TransTypeFormat.mmFormatPhone
         End With
 
         lReturn = mcMisc.Process(mcODBC.DBLoadArray(oTrans, asDupePayers, iMaxCols, lDupCount, Nothing))
@@ -438,7 +438,7 @@ ErrHandler:
 
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             If Not mcPlaybook Is Nothing Then
-                mcPlaybook.MMStatusMsg(StatusMsgCalls.ngMMStatusMsgLongWait, Nothing)
+                mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusWorking, Nothing)
             End If
 
             FormUseObjects()
@@ -512,7 +512,7 @@ ErrHandler:
             End If
 
             If Not mcPlaybook Is Nothing Then
-                mcPlaybook.MMStatusMsg(StatusMsgCalls.ngMMStatusMsgReset, Nothing)
+                mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, Nothing)
             End If
 
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default

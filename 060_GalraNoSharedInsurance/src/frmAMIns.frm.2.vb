@@ -432,11 +432,11 @@ End Class
 Partial Class frmAMIns
 
 	Private Sub txtContactFax_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtContactFax.Enter
-		mcEventSettings.UseObject(txtContactFax, EventAction.GotFocus, Nothing)
+		mcEventSettings.UseObject(txtContactFax, EventAction.ngEAGotFocusPhone, Nothing)
 	End Sub
 
 	Private Sub txtContactFax_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtContactFax.Leave
-		mcEventSettings.UseObject(txtContactFax, EventAction.LostFocus, Nothing)
+		mcEventSettings.UseObject(txtContactFax, EventAction.ngEALostFocusPhone, Nothing)
 	End Sub
 
 	Private Sub txtContactPhone_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtContactPhone.Change
@@ -449,11 +449,11 @@ Partial Class frmAMIns
 	End Sub
 
 	Private Sub txtContactPhone_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtContactPhone.Enter
-		mcEventSettings.UseObject(txtContactPhone, EventAction.GotFocus, Nothing)
+		mcEventSettings.UseObject(txtContactPhone, EventAction.ngEAGotFocusPhone, Nothing)
 	End Sub
 
 	Private Sub txtContactPhone_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtContactPhone.Leave
-		mcEventSettings.UseObject(txtContactPhone, EventAction.LostFocus, Nothing)
+		mcEventSettings.UseObject(txtContactPhone, EventAction.ngEALostFocusPhone, Nothing)
 	End Sub
 
 	Private Sub txtCoPay_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCoPay.Change

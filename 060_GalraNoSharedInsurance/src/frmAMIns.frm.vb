@@ -14,7 +14,7 @@ Partial Friend Class frmAMIns
 	Private Sub lstAuths_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstAuths.ItemDblClick
 
 		' Only a left double-click on an item row opens the record.
-		If AreaType = eListControlPart.ngLstItem Then
+		If AreaType = ListBoxAreaType.constText Then
 			If Button = 1 Then
 				OpenAuthMaint(Index)
 			End If
@@ -35,7 +35,7 @@ Partial Friend Class frmAMIns
 
 	Private Sub lstRefs_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstRefs.ItemDblClick
 
-		If AreaType = eListControlPart.ngLstItem Then
+		If AreaType = ListBoxAreaType.constText Then
 			If Button = 1 Then
 				OpenRefMaint(Index)
 			End If
@@ -55,7 +55,7 @@ Partial Friend Class frmAMIns
 
 	Private Sub lstEligibilityBenefit_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstEligibilityBenefit.ItemDblClick
 
-		If AreaType = eListControlPart.ngLstItem Then
+		If AreaType = ListBoxAreaType.constText Then
 			If Button = 1 Then
 				OpenEligibilityBenefit(Index)
 			End If
@@ -65,7 +65,7 @@ Partial Friend Class frmAMIns
 
 	Private Sub lstFinancialInfo_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstFinancialInfo.ItemDblClick
 
-		If AreaType = eListControlPart.ngLstItem Then
+		If AreaType = ListBoxAreaType.constText Then
 			If Button = 1 Then
 				OpenFinancialnfo(Index)
 			End If
@@ -103,7 +103,7 @@ Partial Friend Class frmAMIns
 
 	Private Sub lstCoPays_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstCoPays.ItemDblClick
 
-		If AreaType = eListControlPart.ngLstItem Then
+		If AreaType = ListBoxAreaType.constText Then
 			If Button = 1 Then
 				' Co-pays cannot be opened while the insurance record is still new.
 				If meMode <> InsListMode.ngModeNew Then
@@ -145,7 +145,7 @@ Partial Friend Class frmAMIns
 			' TRACKER 1710 - System Error message when clicking on the empty lstEligibility box.
 			If mclstElig.ListCount <> 0 Then
 				' Column header has been clicked
-				If (ColNum >= -1 AndAlso AreaType = eListBoxAreas.ngLstHeaderItem) Then
+				If (ColNum >= -1 AndAlso AreaType = ListBoxAreaType.constColumn) Then
 					SortList(ColNum, Nothing)
 				End If
 			End If
@@ -155,7 +155,7 @@ Partial Friend Class frmAMIns
 
 	Private Sub lstEligibility_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstEligibility.ItemDblClick
 
-		If AreaType = eListControlPart.ngLstItem Then
+		If AreaType = ListBoxAreaType.constText Then
 
 			If (lstEligibility.ListIndex >= 0) Then
 				Dim lstEligibility_Index As Short = mclstElig.ListIndex
@@ -198,7 +198,7 @@ Partial Friend Class frmAMIns
 
 	Private Sub lstInsCards_ItemClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstInsCards.ItemClick
 
-		If AreaType = eListControlPart.ngLstItem Then
+		If AreaType = ListBoxAreaType.constText Then
 
 			' The wait cursor covers loading the card image.
 			System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
@@ -223,7 +223,7 @@ Partial Friend Class frmAMIns
 
 		If Button = 1 Then
 
-			If AreaType = eListControlPart.ngLstItem Then
+			If AreaType = ListBoxAreaType.constText Then
 				If lstInsCards.ListIndex >= 0 Then
 					Dim lstInsCards_ListIndex As Short = mclstInsCards.ListIndex
 					If lstInsCards_ListIndex = -1 Then Exit Sub
@@ -249,7 +249,7 @@ Partial Friend Class frmAMIns
 
 	Private Sub lstExternal_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstExternal.ItemDblClick
 
-		If AreaType = eListControlPart.ngLstItem Then
+		If AreaType = ListBoxAreaType.constText Then
 			If lstExternal.ListIndex > -1 Then
 				OpenPayerIntLink()
 			End If
@@ -288,7 +288,7 @@ Partial Friend Class frmAMIns
 			.Where = "where im.created_by = u.user_id and im.external_system_id = es.external_system_id"
 			.OrderBy = "order by external_rec_id"
 			' Column 6 is create_timestamp. It is shown as a date with hours and minutes.
-			.FormatCol(6) = TransTypeFormat.ngFmtDateHhMm
+			.FormatCol(6) = TransTypeFormat.mmFormatDateTimeTimeHHMM
 			If bFromPayer Then
 				.Table = .Table & ", intrf_payer_mstr im"
 				.Where = .Where & " and internal_rec_id = '" & msPayerID & "'"
@@ -317,11 +317,11 @@ ErrorHandler:
 
 		Dim poSysForms As GalraNo.Epm.Components.SystemForms.MITAREXSystemForms
 
-		poSysForms = New GalraNo.Epm.Components.SystemForms.MITAREXSystemForms(mcMisc, mcODBC, mcSecurity, mcPlaybook, mcEventSettings, SourceApplication.ngAMIN)
+		poSysForms = New GalraNo.Epm.Components.SystemForms.MITAREXSystemForms(mcMisc, mcODBC, mcSecurity, mcPlaybook, mcEventSettings, SourceApplication.Insurance)
 		' TRACKER 402 - Epic 9347- Intrfc
 		With poSysForms
-			.DisplayForm = eDisplayForm.ngIntrfPersPayer
-			.Mode = FormMode.ngModeEdit
+			.DisplayForm = .ModeIntLink
+			.Mode = 2 ' frmInterfaceLink (235) FormModes.ngModeOpen
 			.KeyID = msPersonPayerID
 			' Cell 1 of the selected row is external_rec_id, which identifies the link being
 			' edited.
@@ -355,7 +355,7 @@ ErrorHandler:
 
 		moExternalTrans = New MITAREXTransType
 		ReDim vRows(1)
-		poSysForms = New GalraNo.Epm.Components.SystemForms.MITAREXSystemForms(mcMisc, mcODBC, mcSecurity, mcPlaybook, mcEventSettings, SourceApplication.ngAMIN)
+		poSysForms = New GalraNo.Epm.Components.SystemForms.MITAREXSystemForms(mcMisc, mcODBC, mcSecurity, mcPlaybook, mcEventSettings, SourceApplication.Insurance)
 
 		' A person payer that has not been saved yet has no ID to link to. ValidateData(True) must
 		' succeed first, or no menu is shown.
@@ -394,8 +394,8 @@ ErrorHandler:
 			Case 1
 				' TRACKER 402 - Epic 9347- Intrfc
 				With poSysForms
-					.DisplayForm = eDisplayForm.ngIntrfPersPayer
-					.Mode = FormMode.ngModeNew
+					.DisplayForm = .ModeIntLink
+					.Mode = 1 ' frmInterfaceLink (235) FormModes.ngModeNew
 					.KeyID = msPersonPayerID
 					.AltKeyID = vbNullString
 					.SourceType = "intrf_person_payer"
@@ -613,7 +613,7 @@ ExitSub:
 		If Len(moActivateDateTrans.Trans) Then
 			vRows(1) = txtActivateDate
 			' The date in vRows(1) is sent formatted as YYYYMMDD.
-			moActivateDateTrans.FormatCol(1) = TransTypeFormat.ngFmtDateYYYYMMDD
+			moActivateDateTrans.FormatCol(1) = TransTypeFormat.mmFormatDateChar8
 			iRet = mcMisc.Process(mcODBC.DBTransSingle(vRows, moActivateDateTrans, Nothing))
 		End If
 
@@ -649,7 +649,7 @@ SQLActivateDate_Exit:
 			.OrderBy = "ORDER BY 1 DESC"
 			' Dates come back as YYYYMMDD text and are compared as text with CtlText. The array is
 			' indexed (column, row) from 1.
-			.FormatCol(1) = TransTypeFormat.ngFmtDateYYYYMMDD
+			.FormatCol(1) = TransTypeFormat.mmFormatDateChar8
 		End With
 
 		iRet = mcMisc.Process(mcODBC.DBLoadArray(moActivateDateTrans, vPayers, 0, iNumDates, Nothing))

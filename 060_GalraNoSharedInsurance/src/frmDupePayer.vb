@@ -190,7 +190,7 @@ Friend Class frmDupePayer
             .ColumnText(ngListCity) = "State"
             .ColumnText(ngListState) = "Zip"
             .ColumnText(ngListZip) = "Contact Phone"
-            .ColumnStyle(0) = GalraNo.Epm.Components.ListBox.ListStyles.LBS_HIDE
+            .ColumnStyle(0) = GalraNo.Epm.Components.ListBox.ColumnStylesEx.LBS_HIDE
             .ColumnTextStyle(ngListPayerID) = GalraNo.Epm.Components.ListBox.HeaderStyles.Auto
             .ColumnTextStyle(ngListName) = GalraNo.Epm.Components.ListBox.HeaderStyles.Auto
             .ColumnTextStyle(ngListAddress) = GalraNo.Epm.Components.ListBox.HeaderStyles.Auto
@@ -212,7 +212,7 @@ Friend Class frmDupePayer
 
     Private Sub lstListing_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal button As Short, ByVal Shift As Short) Handles lstListing.ItemDblClick
         Select Case AreaType
-            Case GalraNo.Epm.Components.ListBox.AreaTypes.LBS_LIST
+            Case GalraNo.Epm.Components.ListBox.ListBoxAreaType.constText
                 ' Only a left-button double click on a row opens the payer.
                 If button = 1 Then
                     SelectItem()

@@ -224,7 +224,7 @@ Friend Partial Class frmEligibilityBenefitInfo
 		Dim TransType As New MITAREXTransType
 		Cursor.Current = Cursors.WaitCursor
 		If Not mcPlaybook Is Nothing Then
-			mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.ngPlayBookClearMsg2, Nothing) 'Clear message
+			mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing) 'Clear message
 		End If
 		With TransType
 			.Init()

@@ -64,13 +64,13 @@ Partial Friend Class frmEligibilityBenefitInfo
                     .VarColumns = "ssn"
                     If geSource = SourceApplication.ORM Then
                         .FormatCol(1) = TransTypeFormat.Insurance_Name
-                        .FormatCol(2) = TransTypeFormat.alpha7
+                        .FormatCol(2) = TransTypeFormat.mmFormatText
                     Else
-                        .FormatCol(1) = TransTypeFormat.alpha16
-                        .FormatCol(2) = TransTypeFormat.alpha7
+                        .FormatCol(1) = TransTypeFormat.mmFormatText
+                        .FormatCol(2) = TransTypeFormat.mmFormatText
                     End If
                     .FormatCol(4) = TransTypeFormat.Shortdate
-                    .FormatCol(10) = TransTypeFormat.alpha255
+                    .FormatCol(10) = TransTypeFormat.mmFormatText
                     ' Slot order must track the column list and the FormatCol positions set above.
                     moTrans(1) = lblInsuredVal
                     moTrans(2) = lblInsuredSSNVal
@@ -128,10 +128,10 @@ Partial Friend Class frmEligibilityBenefitInfo
                         .VarColumns = "ssn"
                         If geSource = SourceApplication.ORM Then
                             .FormatCol(1) = TransTypeFormat.Insurance_Name
-                            .FormatCol(2) = TransTypeFormat.alpha7
+                            .FormatCol(2) = TransTypeFormat.mmFormatText
                         Else
-                            .FormatCol(1) = TransTypeFormat.alpha16
-                            .FormatCol(2) = TransTypeFormat.alpha7
+                            .FormatCol(1) = TransTypeFormat.mmFormatText
+                            .FormatCol(2) = TransTypeFormat.mmFormatText
                         End If
                         .FormatCol(4) = TransTypeFormat.Shortdate
                         moTrans(1) = lblNameVal
@@ -169,14 +169,14 @@ Partial Friend Class frmEligibilityBenefitInfo
                     With sprInfo
                         .Col = 2
                         .Row = 2
-                        .CellType = FPSpreadADO.CellTypeConstants.CellTypeComboBox
+                        .CellType = GalraNo.Epm.Components.UI.MITAREXSpread.CellTypeConstants.CellTypeComboBox
                         .TypeComboBoxList = "<none>" & vbTab & lsCodeList
                     End With
                 Else
                     With sprInfo
                         .Col = 2
                         .Row = 2
-                        .CellType = FPSpreadADO.CellTypeConstants.CellTypeComboBox
+                        .CellType = GalraNo.Epm.Components.UI.MITAREXSpread.CellTypeConstants.CellTypeComboBox
                         .TypeComboBoxList = "<none>"
                     End With
                 End If
@@ -208,14 +208,14 @@ Partial Friend Class frmEligibilityBenefitInfo
                     With sprInfo
                         .Col = 2
                         .Row = 11
-                        .CellType = FPSpreadADO.CellTypeConstants.CellTypeComboBox
+                        .CellType = GalraNo.Epm.Components.UI.MITAREXSpread.CellTypeConstants.CellTypeComboBox
                         .TypeComboBoxList = "<none>" & vbTab & lsCodeList
                     End With
                 Else
                     With sprInfo
                         .Col = 2
                         .Row = 11
-                        .CellType = FPSpreadADO.CellTypeConstants.CellTypeComboBox
+                        .CellType = GalraNo.Epm.Components.UI.MITAREXSpread.CellTypeConstants.CellTypeComboBox
                         .TypeComboBoxList = "<none>"
                     End With
                 End If
@@ -229,7 +229,7 @@ Partial Friend Class frmEligibilityBenefitInfo
                         If liCol <> 16 And liCol <> 5 And liCol <> 7 And liCol <> 8 And liCol <> 11 Then
                             .Col = 2
                             .Row = liCol
-                            .CellType = FPSpreadADO.CellTypeConstants.CellTypeComboBox
+                            .CellType = GalraNo.Epm.Components.UI.MITAREXSpread.CellTypeConstants.CellTypeComboBox
                             .TypeComboBoxList = "Yes" & vbTab & "No"
                         End If
                     Next liCol
@@ -309,8 +309,8 @@ Partial Friend Class frmEligibilityBenefitInfo
                                 " isnull(Ins_qn2,'') ," & _
                                 " isnull(cast(enc_id as varchar(36)),'')"
                                 ' Columns 13 and 14 are Ins_qn1 and Notes.
-                                .FormatCol(13) = TransTypeFormat.Memo
-                                .FormatCol(14) = TransTypeFormat.Memo
+                                .FormatCol(13) = TransTypeFormat.mmFormatLongText
+                                .FormatCol(14) = TransTypeFormat.mmFormatLongText
                                 .Where = "WHERE benefit_info_id = '" & VB.Replace(msBenefitInfoID, "'", "''") & "'"
                             End With
 
@@ -420,14 +420,14 @@ Partial Friend Class frmEligibilityBenefitInfo
                 ' added, so each read must stay next to its parameter.
                 With macTransTS(1).Procedure
                     .ProcedureName = "ng_add_per_pay_ben_info"
-                    .AddParmVar("pi_created_by", mcMisc.User, TransTypeFormat.varchar)
-                    .AddParmVar("pi_person_id", msPatientPersonID, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_payer_id", msPayerID, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_person_payer_id", msPersonPayerID, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_created_by", mcMisc.User, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_person_id", msPatientPersonID, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_payer_id", msPayerID, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_person_payer_id", msPersonPayerID, TransTypeFormat.mmFormatText)
 
                     Me.sprInfo.GetText((2), 1, lsName)
-                    .AddParmVar("pi_benefit_info_id", msBenefitInfoID, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_spoke_with", lsName, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_benefit_info_id", msBenefitInfoID, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_spoke_with", lsName, TransTypeFormat.mmFormatText)
 
                     ' The billing group text is "description ; tax id ; NPI" as built by the
                     ' group_mstr query, so piece 1 is the tax id and piece 2 the NPI. For "North ;
@@ -436,61 +436,61 @@ Partial Friend Class frmEligibilityBenefitInfo
                     asCodeList = cboBillingGroup.Text.Split(";")
                     ' With no billing group chosen, an empty value is passed unquoted.
                     If cboBillingGroup.Text = VB.Constants.vbNullString Then
-                        .AddParmVar("pi_billing_group", "", TransTypeFormat.alphanoquotes)
+                        .AddParmVar("pi_billing_group", "", TransTypeFormat.mmFormatNoQuotes)
                     Else
-                        .AddParmVar("pi_billing_group", mcMisc.MMGetCurrentComboValue(cboBillingGroup, 1, cboBillingGroup.ListIndex), TransTypeFormat.alpha50)
+                        .AddParmVar("pi_billing_group", mcMisc.MMGetCurrentComboValue(cboBillingGroup, 1, cboBillingGroup.ListIndex), TransTypeFormat.mmFormatText)
                     End If
                     If VB.UBound(asCodeList) >= 2 Then
-                        .AddParmVar("pi_national_provider_id", asCodeList(2).ToString, TransTypeFormat.alpha50)
+                        .AddParmVar("pi_national_provider_id", asCodeList(2).ToString, TransTypeFormat.mmFormatText)
                     Else
-                        .AddParmVar("pi_national_provider_id", "", TransTypeFormat.alphanoquotes)
+                        .AddParmVar("pi_national_provider_id", "", TransTypeFormat.mmFormatNoQuotes)
                     End If
                     If VB.UBound(asCodeList) >= 1 Then
-                        .AddParmVar("pi_tax_id_nbr", asCodeList(1).ToString, TransTypeFormat.alpha50)
+                        .AddParmVar("pi_tax_id_nbr", asCodeList(1).ToString, TransTypeFormat.mmFormatText)
                     Else
-                        .AddParmVar("pi_tax_id_nbr", "", TransTypeFormat.alphanoquotes)
+                        .AddParmVar("pi_tax_id_nbr", "", TransTypeFormat.mmFormatNoQuotes)
                     End If
                     Me.sprInfo.GetText((2), 3, lsName)
-                    .AddParmVar("pi_eligible_for_dos", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_eligible_for_dos", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 4, lsName)
-                    .AddParmVar("pi_ref_auth_reqd", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_ref_auth_reqd", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 5, lsName)
-                    .AddParmVar("pi_pcp_name", lsName, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_pcp_name", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 6, lsName)
-                    .AddParmVar("pi_patient_restricted_pcp", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_patient_restricted_pcp", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 7, lsName)
-                    .AddParmVar("pi_medical_group", lsName, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_medical_group", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 8, lsName)
-                    .AddParmVar("pi_assigned_hospital", lsName, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_assigned_hospital", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 9, lsName)
-                    .AddParmVar("pi_pre_existing_cond", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_pre_existing_cond", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 10, lsName)
-                    .AddParmVar("pi_pre_existing_cover", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_pre_existing_cover", lsName, TransTypeFormat.mmFormatText)
                     ' With no benefit type chosen, an empty value is passed unquoted.
                     If cboBenefitType.Text = VB.Constants.vbNullString Then
-                        .AddParmVar("pi_type_of_benefit_id", "", TransTypeFormat.alphanoquotes)
+                        .AddParmVar("pi_type_of_benefit_id", "", TransTypeFormat.mmFormatNoQuotes)
                     Else
-                        .AddParmVar("pi_type_of_benefit_id", mcMisc.MMGetCurrentComboValue(cboBenefitType, 1, cboBenefitType.ListIndex), TransTypeFormat.alpha50)
+                        .AddParmVar("pi_type_of_benefit_id", mcMisc.MMGetCurrentComboValue(cboBenefitType, 1, cboBenefitType.ListIndex), TransTypeFormat.mmFormatText)
                     End If
                     Me.sprInfo.GetText((2), 12, lsName)
-                    .AddParmVar("pi_benefit_covered", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_benefit_covered", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 13, lsName)
-                    .AddParmVar("pi_svcs_covered_diag", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_svcs_covered_diag", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 14, lsName)
-                    .AddParmVar("pi_repair_Replace_covered", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_repair_Replace_covered", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 15, lsName)
-                    .AddParmVar("pi_proc_approval_req", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_proc_approval_req", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 17, lsName)
-                    .AddParmVar("pi_pre_auth_req", lsName, TransTypeFormat.alphaNumeric5)
-                    .AddParmVar("pi_Ins_qn1", txtUdqn1, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_Ins_qn2", txtUdqn2, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_notes", txtNotes, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_pre_auth_req", lsName, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_Ins_qn1", txtUdqn1, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_Ins_qn2", txtUdqn2, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_notes", txtNotes, TransTypeFormat.mmFormatText)
 
                     ' The encounter id is only sent when an encounter number is shown.
                     If txtEncounterNbr.Text <> String.Empty Then
-                        .AddParmVar("pi_enc_id", msEncounterID, TransTypeFormat.alpha50)
+                        .AddParmVar("pi_enc_id", msEncounterID, TransTypeFormat.mmFormatText)
                     End If
-                    .AddParmVar("pi_new_benefit", "Y", TransTypeFormat.alpha50)
+                    .AddParmVar("pi_new_benefit", "Y", TransTypeFormat.mmFormatText)
                 End With
                 eInsErrorCode = modInsurance.ProcessInsuranceError(mcMisc, mcODBC.DBExecManyTS(macTransTS, False, False))
 
@@ -563,69 +563,69 @@ Partial Friend Class frmEligibilityBenefitInfo
 
                 With macTransTS(1).Procedure
                     .ProcedureName = "ng_update_per_pay_ben_info"
-                    .AddParmVar("pi_modified_by", mcMisc.User, TransTypeFormat.varchar)
-                    .AddParmVar("pi_person_id", msPatientPersonID, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_payer_id", msPayerID, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_person_payer_id", msPersonPayerID, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_modified_by", mcMisc.User, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_person_id", msPatientPersonID, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_payer_id", msPayerID, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_person_payer_id", msPersonPayerID, TransTypeFormat.mmFormatText)
 
                     Me.sprInfo.GetText((2), 1, lsName)
-                    .AddParmVar("pi_benefit_info_id", msBenefitInfoID, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_spoke_with", lsName, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_benefit_info_id", msBenefitInfoID, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_spoke_with", lsName, TransTypeFormat.mmFormatText)
 
                     asCodeList = cboBillingGroup.Text.Split(";")
                     If cboBillingGroup.Text = VB.Constants.vbNullString Then
-                        .AddParmVar("pi_billing_group", "", TransTypeFormat.alphanoquotes)
+                        .AddParmVar("pi_billing_group", "", TransTypeFormat.mmFormatNoQuotes)
                     Else
-                        .AddParmVar("pi_billing_group", mcMisc.MMGetCurrentComboValue(cboBillingGroup, 1, cboBillingGroup.ListIndex), TransTypeFormat.alpha50)
+                        .AddParmVar("pi_billing_group", mcMisc.MMGetCurrentComboValue(cboBillingGroup, 1, cboBillingGroup.ListIndex), TransTypeFormat.mmFormatText)
                     End If
                     If VB.UBound(asCodeList) >= 2 Then
-                        .AddParmVar("pi_national_provider_id", asCodeList(2).ToString, TransTypeFormat.alpha50)
+                        .AddParmVar("pi_national_provider_id", asCodeList(2).ToString, TransTypeFormat.mmFormatText)
                     Else
-                        .AddParmVar("pi_national_provider_id", "", TransTypeFormat.alphanoquotes)
+                        .AddParmVar("pi_national_provider_id", "", TransTypeFormat.mmFormatNoQuotes)
                     End If
                     If VB.UBound(asCodeList) >= 1 Then
-                        .AddParmVar("pi_tax_id_nbr", asCodeList(1).ToString, TransTypeFormat.alpha50)
+                        .AddParmVar("pi_tax_id_nbr", asCodeList(1).ToString, TransTypeFormat.mmFormatText)
                     Else
-                        .AddParmVar("pi_tax_id_nbr", "", TransTypeFormat.alphanoquotes)
+                        .AddParmVar("pi_tax_id_nbr", "", TransTypeFormat.mmFormatNoQuotes)
                     End If
                     Me.sprInfo.GetText((2), 3, lsName)
-                    .AddParmVar("pi_eligible_for_dos", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_eligible_for_dos", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 4, lsName)
-                    .AddParmVar("pi_ref_auth_reqd", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_ref_auth_reqd", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 5, lsName)
-                    .AddParmVar("pi_pcp_name", lsName, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_pcp_name", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 6, lsName)
-                    .AddParmVar("pi_patient_restricted_pcp", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_patient_restricted_pcp", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 7, lsName)
-                    .AddParmVar("pi_medical_group", lsName, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_medical_group", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 8, lsName)
-                    .AddParmVar("pi_assigned_hospital", lsName, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_assigned_hospital", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 9, lsName)
-                    .AddParmVar("pi_pre_existing_cond", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_pre_existing_cond", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 10, lsName)
-                    .AddParmVar("pi_pre_existing_cover", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_pre_existing_cover", lsName, TransTypeFormat.mmFormatText)
                     If cboBenefitType.Text = VB.Constants.vbNullString Then
-                        .AddParmVar("pi_type_of_benefit_id", "", TransTypeFormat.alphanoquotes)
+                        .AddParmVar("pi_type_of_benefit_id", "", TransTypeFormat.mmFormatNoQuotes)
                     Else
-                        .AddParmVar("pi_type_of_benefit_id", mcMisc.MMGetCurrentComboValue(cboBenefitType, 1, cboBenefitType.ListIndex), TransTypeFormat.alpha50)
+                        .AddParmVar("pi_type_of_benefit_id", mcMisc.MMGetCurrentComboValue(cboBenefitType, 1, cboBenefitType.ListIndex), TransTypeFormat.mmFormatText)
                     End If
                     Me.sprInfo.GetText((2), 12, lsName)
-                    .AddParmVar("pi_benefit_covered", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_benefit_covered", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 13, lsName)
-                    .AddParmVar("pi_svcs_covered_diag", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_svcs_covered_diag", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 14, lsName)
-                    .AddParmVar("pi_repair_Replace_covered", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_repair_Replace_covered", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 15, lsName)
-                    .AddParmVar("pi_proc_approval_req", lsName, TransTypeFormat.alphaNumeric5)
+                    .AddParmVar("pi_proc_approval_req", lsName, TransTypeFormat.mmFormatText)
                     Me.sprInfo.GetText((2), 17, lsName)
-                    .AddParmVar("pi_pre_auth_req", lsName, TransTypeFormat.alphaNumeric5)
-                    .AddParmVar("pi_Ins_qn1", txtUdqn1, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_Ins_qn2", txtUdqn2, TransTypeFormat.alpha50)
-                    .AddParmVar("pi_notes", txtNotes, TransTypeFormat.alpha50)
+                    .AddParmVar("pi_pre_auth_req", lsName, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_Ins_qn1", txtUdqn1, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_Ins_qn2", txtUdqn2, TransTypeFormat.mmFormatText)
+                    .AddParmVar("pi_notes", txtNotes, TransTypeFormat.mmFormatText)
 
                     If txtEncounterNbr.Text <> String.Empty Then
-                        .AddParmVar("pi_enc_id", msEncounterID, TransTypeFormat.alpha50)
-                        .AddParmVar("pi_new_benefit", "Y", TransTypeFormat.alpha50)
+                        .AddParmVar("pi_enc_id", msEncounterID, TransTypeFormat.mmFormatText)
+                        .AddParmVar("pi_new_benefit", "Y", TransTypeFormat.mmFormatText)
                     End If
                 End With
                 eInsErrorCode = modInsurance.ProcessInsuranceError(mcMisc, mcODBC.DBExecManyTS(macTransTS, False, False))

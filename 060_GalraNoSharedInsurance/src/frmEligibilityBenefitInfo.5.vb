@@ -105,7 +105,7 @@ Partial Friend Class frmEligibilityBenefitInfo
 
             ' Only ngChangesMade marks the form dirty. A cancelled or unchanged search leaves the
             ' flag as it was.
-            If iStatus = GalraNo.Epm.Components.Search.SearchAddRemove.AddRemoveStatus.ngChangesMade Then
+            If iStatus = GalraNo.Epm.Components.Search.SearchAddRemove.AddRemoveStatus.ngSearchCompleted Then
                 mbDirty = True
             End If
         End With
@@ -140,7 +140,7 @@ Partial Friend Class frmEligibilityBenefitInfo
             .ColumnText(1) = "SIM Desc"
             .ColumnText(2) = "SIM Lib ID"
 
-            .ScrollBars = GalraNo.Epm.Components.ListBox.ListBoxScrollBarConstants.ngVertical
+            .ScrollBars = GalraNo.Epm.Components.ListBox.ListBoxScrollBarConstants.scrollVert
 
         End With
 
@@ -334,7 +334,7 @@ Partial Friend Class frmEligibilityBenefitInfo
                 .VarColumns = "enc_id"
                 ' Vars and VarFormat index from 1, matching the single column named in VarColumns.
                 .Vars(1) = Nothing
-                .VarFormat(1) = Epm.Components.Odbc.TransTypeFormat.ngString
+                .VarFormat(1) = Epm.Components.Odbc.TransTypeFormat.mmFormatText
             End With
             iAnswer = mcMisc.Process(mcODBC.DBTransSingle(values, mcTrans))
             txtEncounterNbr.Text = String.Empty

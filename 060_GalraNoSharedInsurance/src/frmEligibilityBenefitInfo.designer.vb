@@ -676,7 +676,7 @@ Partial Class frmEligibilityBenefitInfo
         Me.lstSearch.Location = New System.Drawing.Point(740, 400)
         Me.lstSearch.Name = "lstSearch"
         Me.lstSearch.Parent = Me
-        Me.lstSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.ssAlignTextDefault
+        Me.lstSearch.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.[Default]
         Me.lstSearch.ScrollTips = False
         Me.lstSearch.Size = New System.Drawing.Size(45, 25)
         Me.lstSearch.TabIndex = 240
@@ -696,7 +696,7 @@ Partial Class frmEligibilityBenefitInfo
         Me._lstTempTable_0.Location = New System.Drawing.Point(740, 397)
         Me._lstTempTable_0.Name = "_lstTempTable_0"
         Me._lstTempTable_0.Parent = Me
-        Me._lstTempTable_0.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.ssAlignTextDefault
+        Me._lstTempTable_0.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.[Default]
         Me._lstTempTable_0.ScrollTips = False
         Me._lstTempTable_0.Size = New System.Drawing.Size(93, 28)
         Me._lstTempTable_0.TabIndex = 243
@@ -758,7 +758,7 @@ Partial Class frmEligibilityBenefitInfo
         Me.cboBenefitType.BulkUpdate = False
         Me.cboBenefitType.CalledFromTasking = False
         Me.cboBenefitType.CheckList = False
-        Me.cboBenefitType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ssComboDropDownList
+        Me.cboBenefitType.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboBenefitType.GrandeItemList = False
         Me.cboBenefitType.Indented = False
         Me.cboBenefitType.Location = New System.Drawing.Point(616, 370)
@@ -780,7 +780,7 @@ Partial Class frmEligibilityBenefitInfo
         Me.cboBillingGroup.BulkUpdate = False
         Me.cboBillingGroup.CalledFromTasking = False
         Me.cboBillingGroup.CheckList = False
-        Me.cboBillingGroup.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.ssComboDropDownList
+        Me.cboBillingGroup.ComboStyle = GalraNo.Epm.Components.UI.MITAREXComboEx.NGComboBoxStyle.DropDownList
         Me.cboBillingGroup.GrandeItemList = False
         Me.cboBillingGroup.Indented = False
         Me.cboBillingGroup.Location = New System.Drawing.Point(600, 397)

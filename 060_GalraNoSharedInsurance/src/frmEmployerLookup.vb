@@ -57,7 +57,7 @@ Friend Class frmEmployerLookup
         .AddItem("&New...", 0, True, True, False)
         .AddItem("&Open...", 0, True, True, False) '2
             'Disable the New as needed
-            oPopupMenu(1).Enabled = mcSecurity.CheckModuleAddAccess(GalraNo.Epm.Components.Security.PermPosModule.Employer)
+            oPopupMenu(1).Enabled = mcSecurity.CheckModuleAddAccess(GalraNo.Epm.Components.Security.PermPosModule.ngMFEmployerSecure)
             'Disable the Open as needed
             oPopupMenu(2).Enabled = CBool(IIf(mclstListing.ListIndex = -1, False, True))
 
@@ -112,7 +112,7 @@ Friend Class frmEmployerLookup
     Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
 
         ' Close is the only place that sets ngSearchCancel.
-        meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngSearchCancel
+        meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngLookupStatusCancelled
         Close()
 
     End Sub
@@ -124,7 +124,7 @@ Friend Class frmEmployerLookup
     Private Sub cmdFind_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdFind.Click
 
         System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.ngStatusMsgFind, Nothing)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusSearching, Nothing)
         SQL("FIND")
 
         fraSearchResults.Visible = True
@@ -134,7 +134,7 @@ Friend Class frmEmployerLookup
             lstListing.Focus()
         End If
 
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.ngStatusMsgNone, Nothing)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing)
         System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
 
     End Sub
@@ -165,7 +165,7 @@ Friend Class frmEmployerLookup
                 meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngAddEmployer
             End With
 
-        ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngChartGuarSearch Then
+        ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchChartGuar Then
 
             poEmployer = New frmAMEmployer(Me.mcMisc, Me.mcODBC, Me.mcEventSettings, Me.mcPlaybook, Me.mcSecurity, Me.mcLicense, Me.mcSigEvents)
             With poEmployer
@@ -180,7 +180,7 @@ Friend Class frmEmployerLookup
 
             End With
 
-        ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEncGuarSearch Then
+        ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchEncGuar Then
 
             poEmployer = New frmAMEmployer(Me.mcMisc, Me.mcODBC, Me.mcEventSettings, Me.mcPlaybook, Me.mcSecurity, Me.mcLicense, Me.mcSigEvents)
             With poEmployer
@@ -195,7 +195,7 @@ Friend Class frmEmployerLookup
 
             End With
 
-        ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngInsSearch Then
+        ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchInsEmp Then
 
             poEmployer = New frmAMEmployer(Me.mcMisc, Me.mcODBC, Me.mcEventSettings, Me.mcPlaybook, Me.mcSecurity, Me.mcLicense, Me.mcSigEvents)
             With poEmployer
@@ -253,7 +253,7 @@ Friend Class frmEmployerLookup
                     mcMisc.ShowMessageBox("This employer is already attached to this person.  Please select another.", MsgBoxStyle.Exclamation, String.Empty)
                 End If
 
-            ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngChartGuarSearch Then
+            ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchChartGuar Then
 
                 poEmployer = New frmAMEmployer(Me.mcMisc, Me.mcODBC, Me.mcEventSettings, Me.mcPlaybook, Me.mcSecurity, Me.mcLicense, Me.mcSigEvents)
                 With poEmployer
@@ -264,7 +264,7 @@ Friend Class frmEmployerLookup
                     miEmployerStatus = .Status
                 End With
 
-            ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEncGuarSearch Then
+            ElseIf meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchEncGuar Then
 
                 poEmployer = New frmAMEmployer(Me.mcMisc, Me.mcODBC, Me.mcEventSettings, Me.mcPlaybook, Me.mcSecurity, Me.mcLicense, Me.mcSigEvents)
                 With poEmployer
@@ -279,7 +279,7 @@ Friend Class frmEmployerLookup
 
         Else
             'Here for the insurance responsibilities
-            If meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngInsSearch Then
+            If meMode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchInsEmp Then
 
                 poEmployer = New frmAMEmployer(Me.mcMisc, Me.mcODBC, Me.mcEventSettings, Me.mcPlaybook, Me.mcSecurity, Me.mcLicense, Me.mcSigEvents)
                 With poEmployer
@@ -316,13 +316,13 @@ Friend Class frmEmployerLookup
 	Private Sub frmEmployerLookup_Load(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         Cursor.Current = Cursors.WaitCursor
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.ngStatusMsgLoad, Nothing)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusLoading, Nothing)
 
         MyBase.HelpFile = GalraNo.Epm.Components.Misc.HelpFileEnum.PMA
-        MyBase.HelpTopic = GalraNo.Epm.Components.Misc.HelpTopicEnum.Ins_Employer_Lookup
+        MyBase.HelpTopic = GalraNo.Epm.Components.Misc.HelpTopicEnum.Employer_Lookup
 
         ' Status starts at vbNothing; only Close, NewEmployer and SelectEmployer change it.
-        meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.vbNothing
+        meSearchStatus = GalraNo.Epm.Components.Misc.LookupSearchStatus.ngLookupStatusUndefined
         SetTabOrder()
 
         ' mbLoading suppresses the "No records were found!" box for the Find that FormatForm can
@@ -336,7 +336,7 @@ Friend Class frmEmployerLookup
         FormatForm(meMode)
         mbLoading = False
 
-        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.ngStatusMsgNone, Nothing)
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady, Nothing)
         System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
 
 	End Sub
@@ -426,7 +426,7 @@ Friend Class frmEmployerLookup
     ''' </summary>
     Private Sub FormatForm(ByRef eMode As Components.Misc.EmployerLookupSearchMode)
         Select Case eMode
-            Case (GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngChartGuarSearch), (GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEncGuarSearch)
+            Case (GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchChartGuar), (GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchEncGuar)
                 Me.Text = "Guarantor Search"
 
                 ' Setting the box raises CheckStateChanged, and its handler clears and disables
@@ -509,12 +509,12 @@ Friend Class frmEmployerLookup
             .ColumnText(6) = "State"
             .ColumnText(7) = "Zip"
             .ColumnText(8) = "Country"
-            .ColumnTextStyle(3) = GalraNo.Epm.Components.ListBox.HeaderStyles.ngHdrAlignLeft
-            .ColumnTextStyle(4) = GalraNo.Epm.Components.ListBox.HeaderStyles.ngHdrAlignLeft
-            .ColumnTextStyle(5) = GalraNo.Epm.Components.ListBox.HeaderStyles.ngHdrAlignLeft
-            .ColumnTextStyle(6) = GalraNo.Epm.Components.ListBox.HeaderStyles.ngHdrAlignLeft
-            .ColumnTextStyle(7) = GalraNo.Epm.Components.ListBox.HeaderStyles.ngHdrAlignLeft
-            .ColumnTextStyle(8) = GalraNo.Epm.Components.ListBox.HeaderStyles.ngHdrAlignLeft
+            .ColumnTextStyle(3) = GalraNo.Epm.Components.ListBox.HeaderStyles.Left
+            .ColumnTextStyle(4) = GalraNo.Epm.Components.ListBox.HeaderStyles.Left
+            .ColumnTextStyle(5) = GalraNo.Epm.Components.ListBox.HeaderStyles.Left
+            .ColumnTextStyle(6) = GalraNo.Epm.Components.ListBox.HeaderStyles.Left
+            .ColumnTextStyle(7) = GalraNo.Epm.Components.ListBox.HeaderStyles.Left
+            .ColumnTextStyle(8) = GalraNo.Epm.Components.ListBox.HeaderStyles.Left
             .SetHeader()
             .RecalcHorizontalExtent()
             .AutoRespond = False
@@ -589,11 +589,11 @@ Friend Class frmEmployerLookup
                 ' A column showing the ascending arrow is re-sorted descending. Any other column
                 ' is sorted ascending and becomes the current one.
                 If .ColumnPicture(ColNum).Equals(Me.pSortAsc) Then
-                    .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.ngLbxSortColsDesc, False, "")
+                    .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
                     .ColumnPicture(ColNum) = Me.pSortDesc
                 Else
                     .ColumnPicture(ColumnCurr) = Nothing
-                    .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.ngLbxSortColsAsc, False, "")
+                    .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                     .ColumnPicture(ColNum) = Me.pSortAsc
                     ColumnCurr = ColNum
                 End If
@@ -727,7 +727,7 @@ Friend Class frmEmployerLookup
                     .OrderBy = "order by EM.name"
                     ' FormatCol indexes match the list columns: 4 is Address and 8 is Country,
                     ' shown through the ml_country code list.
-                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.ngTransColFormatAddress
+                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatFullAddress
                     .FormatCol(8) = GalraNo.Epm.Components.Odbc.TransTypeFormat.ngTransColFormatListCode
                     .CodeListFile(8) = "ml_country"
                     .BlankCol = 1
@@ -753,7 +753,7 @@ Friend Class frmEmployerLookup
                         Else
                             mclstListing.CellPicture(i, 0, Nothing) = imgOtherEmployer
                         End If
-                        mclstListing.CellPictureAlign(i, 0, Nothing) = GalraNo.Epm.Components.ListBox.PictureHAlignments.ngPicHorzCenter
+                        mclstListing.CellPictureAlign(i, 0, Nothing) = GalraNo.Epm.Components.ListBox.PictureHAlignments.Center
                     Next i
 
                     If mclstListing.ListCount > 0 Then

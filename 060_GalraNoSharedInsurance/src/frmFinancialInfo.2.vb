@@ -206,7 +206,7 @@ Partial Friend Class frmFinancialInfo
         Dim cTransLocal As New MITAREXTransType
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         If mcPlaybook IsNot Nothing Then
-            mcPlaybook.MMStatusMsg(StatusMsgCalls.ngStatusMsgFormLoad)
+            mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusLoadingForm)
         End If
         ' Set ODBC values
         With cTransLocal
@@ -282,19 +282,19 @@ Partial Friend Class frmFinancialInfo
             .MaxRows = 16
 
             .UnitType = 2
-            .set_ColWidth(1, CInt(.Width) - .get_RowHeaderColWidth(0))
+            .ColWidth(1) = CInt(.Width) - .RowHeaderColWidth(0)
 
             ' lengthen the spreadsheet
-            .set_ColWidth(1, 267)
-            .set_ColWidth(2, 267)
+            .ColWidth(1) = 267
+            .ColWidth(2) = 267
             ' The width includes a 5-unit margin beyond the two columns, for example 267 + 267 + 5
             ' = 539.
-            .Width = (CInt(.get_ColWidth(1)) + CInt(.get_ColWidth(2))) + 5
+            .Width = (CInt(.ColWidth(1)) + CInt(.ColWidth(2))) + 5
             .Col = 1
             ' Row -1 addresses every row. The lock, back colour and alignment set next therefore
             ' apply to the whole label column, and each row also gets 17 units of extra height.
             .Row = -1
-            .set_RowHeight(-1, .get_RowHeight(-1) + 17)
+            .RowHeight(-1) = .RowHeight(-1) + 17
             .Lock = True
             .BackColor = Me.BackColor
             .TypeHAlign = 1

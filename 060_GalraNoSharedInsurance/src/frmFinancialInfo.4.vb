@@ -43,13 +43,13 @@ Partial Friend Class frmFinancialInfo
 					.VarColumns = "ssn"
 					If modInsurance.geSource = Epm.Components.Misc.SourceApplication.Claims Then
 						.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.mmFormatFullName
-						.FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.ngpatientDOB
+						.FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.mmFormatDate
 					Else
 						.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.ngFName
 						.FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.ngLName
 					End If
 					.FormatCol(4) = Epm.Components.Odbc.TransTypeFormat.ngDate
-					.FormatCol(10) = Epm.Components.Odbc.TransTypeFormat.ngPhone
+					.FormatCol(10) = Epm.Components.Odbc.TransTypeFormat.mmFormatPhone
 					' assign colums to objects
 					moTrans(1) = lblInsuredVal
 					moTrans(2) = lblInsuredSSNVal
@@ -92,7 +92,7 @@ Partial Friend Class frmFinancialInfo
 
 						If modInsurance.geSource = Epm.Components.Misc.SourceApplication.Claims Then
 							.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.mmFormatFullName
-							.FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.ngpatientDOB
+							.FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.mmFormatDate
 						Else
 							.FormatCol(1) = Epm.Components.Odbc.TransTypeFormat.ngFName
 							.FormatCol(2) = Epm.Components.Odbc.TransTypeFormat.ngLName
@@ -232,7 +232,7 @@ Partial Friend Class frmFinancialInfo
 									" isnull(cast(enc_id as varchar(36)),'') "
 
 								.Where = "WHERE financial_info_id = '" & Replace(msFinancialInfoID, "'", "''") & "'"
-								.FormatCol(17) = Epm.Components.Odbc.TransTypeFormat.ngMemo
+								.FormatCol(17) = Epm.Components.Odbc.TransTypeFormat.mmFormatLongText
 
 							End With
 

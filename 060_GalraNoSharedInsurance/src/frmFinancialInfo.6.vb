@@ -395,8 +395,8 @@ Partial Friend Class frmFinancialInfo
             ' populate oMenu by code
 
 
-            .AddItem("Open Existing Encounters...", mntPopupMenuOptionsEnum.Static, True, True, False)
-            .AddItem("Clear Encounter", mntPopupMenuOptionsEnum.Static, True, True, False)
+            .AddItem("Open Existing Encounters...", 0, True, True, False)
+            .AddItem("Clear Encounter", 0, True, True, False)
             .Item(1).Enabled = True
             ' Clear is offered only while an encounter number is shown.
             If txtEncounterNbr.Text <> String.Empty Then
@@ -479,7 +479,7 @@ Partial Friend Class frmFinancialInfo
                 .VarColumns = "enc_id"
                 ' Setting enc_id to Nothing is what removes the link on this financial record.
                 .Vars(1) = Nothing
-                .VarFormat(1) = TransTypeFormat.tcchar
+                .VarFormat(1) = TransTypeFormat.mmFormatText
             End With
 
             nRes = mcMisc.Process(mcODBC.DBTransSingle(vParams, oTrans, Nothing))

@@ -66,7 +66,7 @@ Partial Class frmInsList
 		Me.lstRelations.IsSizing = False
 		Me.lstRelations.Location = New System.Drawing.Point(34, 40)
 		Me.lstRelations.Name = "lstRelations"
-		Me.lstRelations.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.AllLeft
+		Me.lstRelations.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
 		Me.lstRelations.Size = New System.Drawing.Size(626, 146)
 		Me.lstRelations.TabIndex = 4
 		''

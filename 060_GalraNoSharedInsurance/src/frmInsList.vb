@@ -147,7 +147,7 @@ Friend Class frmInsList
 	''' </summary>
 	Private Sub MMClipTextLabel()
 		
-		If geSource = SourceApplication.PM Then
+		If geSource = SourceApplication.AppPM Then
 			lblPatName.Text = mcMisc.ClipText(lblPatName.Text, lblPatName)
 		End If
 		
@@ -378,7 +378,7 @@ Friend Class frmInsList
 
     Private Sub lstRelations_ItemClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstRelations.ItemClick
 
-        If Not mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance) Then Exit Sub
+        If Not mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure) Then Exit Sub
 
 		'watch for click over the Delete (X) Column
 		If AreaType = 5 And Button = 1 Then
@@ -394,7 +394,7 @@ Friend Class frmInsList
 
                                 If (TypeOf (.CellPicture(.ListIndex, ColNum)) Is MITAREXListBox.MITAREXNullImage) Then
                                     'We are toggeling
-                                    .CellPictureAlign(.ListIndex, 1) = PictureHAlignments.pHAlign_Right
+                                    .CellPictureAlign(.ListIndex, 1) = PictureHAlignments.Right
                                     .CellPicture(.ListIndex, 1) = mpCheck
                                 Else
                                     'We are turning off
@@ -413,7 +413,7 @@ Friend Class frmInsList
 	
 	Private Sub lstRelations_KeyDown(ByRef KeyCode As Short, ByRef Shift As Short) Handles lstRelations.KeyDownEvent
 		
-		If Not mcSecurity.CheckModuleDeleteAccess(PermPosModule.Insurance) Then Exit Sub
+		If Not mcSecurity.CheckModuleDeleteAccess(PermPosModule.ngInsListingSecure) Then Exit Sub
 		
 		' 46 is the Delete key code.
 		If mclstRelations.ListIndex > -1 And KeyCode = 46 Then
@@ -429,7 +429,7 @@ Friend Class frmInsList
 	
 	Private Sub lstRelations_KeyPress(ByRef KeyAscii As Short) Handles lstRelations.KeyPress
 
-        If Not mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance) Then Exit Sub
+        If Not mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure) Then Exit Sub
 
 		' 13 is Enter, and it opens only plan rows at level 1.
 		If KeyAscii = 13 Then
@@ -479,7 +479,7 @@ Friend Class frmInsList
                     .table = "person"
                     .columns = "first_name,middle_name,last_name"
                     .where = "WHERE person_id = '" & SqlText(msPersonID) & "'"
-                    .FormatCol(1) = TransTypeFormat.FullName
+                    .FormatCol(1) = TransTypeFormat.mmFormatFullName
                     ' The query writes its result into the label given in moTrans(1), and
                     ' msPatName is then read back from the label.
                     moTrans(1) = lblPatName
@@ -504,8 +504,8 @@ Friend Class frmInsList
                     ' Both halves of this UNION return 20 columns. FormatCol 8 and 18 match the
                     ' expiration and effective date positions.
                     .columns = "per.person_id, per.last_name, per.first_name, per.middle_name, '', pp.payer_id, pp.payer_name " & "PN, policy_exp_date, pp.employer_id, '', 'Y', pp.def_cob, pp.person_payer_id, pp.plan_nbr, " & "pp.policy_nbr, pp.group_name, pp.group_nbr, pp.policy_eff_date, pp.delete_ind, pp.new_emp_ins_ind "
-                    .FormatCol(8) = TransTypeFormat.Datev2
-                    .FormatCol(18) = TransTypeFormat.Datev2
+                    .FormatCol(8) = TransTypeFormat.mmFormatDate
+                    .FormatCol(18) = TransTypeFormat.mmFormatDate
                     .table = "person per, person_payer pp"
                     .where = "WHERE (per.person_id = '" & SqlText(msPersonID) & "') and (per.person_id = pp.person_id) " & "UNION SELECT per.person_id, " & "per.last_name, per.first_name, per.middle_name, '', emp.payer_id, payer_mstr.payer_name PN, '', " & "pemp.employer_id, employer_mstr.name, 'N', NULL, emp.employer_payer_id, '', '', '', '', '', '', '' FROM person per, employer_payers emp, person_employers pemp, payer_mstr, employer_mstr WHERE (per.person_id = '" & SqlText(msPersonID) & "') and (per.person_id = pemp.person_id) and (emp.employer_id = pemp.employer_id) " & "and (emp.employer_id = employer_mstr.employer_id) and (emp.payer_id = payer_mstr.payer_id) and (emp.delete_ind <> 'Y' or emp.delete_ind is null)"
                     ' Sorting by column 11 descending puts own plans ('Y') before employer plans
@@ -526,7 +526,7 @@ Friend Class frmInsList
                     ' With no own or employer plans, the tree still gets the "Patient" row.
                     ' patInsuranceList is emptied so that a close writes nothing stale.
                     With mclstRelations
-                        iPos = .AddTreeItem("Patient", 0)
+                        iPos = .AddTreeItem("Patient", 0, 0)
                         .CellPicture(0, PayersListColumns.PAYER_ID_COL) = pPerson
                         .ItemDataString(0) = msPersonID
                         If patInsuranceList.Count > 0 Then
@@ -546,8 +546,8 @@ Friend Class frmInsList
                     ' Both halves of this UNION return 19 columns. Relatives with relation code
                     ' '21' or 'G8' are listed only when that relative is this patient's guarantor.
                     .columns = "per.person_id, per.last_name, per.first_name, per.middle_name, ct.description, pp.payer_id, pp.payer_name " & "PN, pp.policy_exp_date, pp.employer_id, '', 'Y', pp.def_cob, pp.person_payer_id, pp.plan_nbr, " & "pp.policy_nbr, pp.group_name, pp.group_nbr, pp.policy_eff_date, pp.delete_ind"
-                    .FormatCol(8) = TransTypeFormat.Datev2
-                    .FormatCol(18) = TransTypeFormat.Datev2
+                    .FormatCol(8) = TransTypeFormat.mmFormatDate
+                    .FormatCol(18) = TransTypeFormat.mmFormatDate
                     .table = "person_relationship pr, person per, code_tables ct, person_payer pp "
                     .where = "WHERE (pr.related_person_id = '" & SqlText(msPersonID) & "') and (per.person_id = pr.person_id) " & "and (ct.code = pr.relation_code and ct.code_type = 'relation') and (pp.person_id = pr.person_id) " & "and (pr.delete_ind <> 'Y' or pr.delete_ind is null) and ((pr.relation_code <> '21') and (pr.relation_code <> 'G8') or exists " & "(select pt.guar_id from patient pt where pt.person_id = '" & SqlText(msPersonID) & "'" & "and pt.guar_id = per.person_id)) " & "UNION SELECT per.person_id, " & "per.last_name, per.first_name, per.middle_name, ct.description,employer_payers.payer_id, payer_mstr.payer_name PN, '', " & "person_employers.employer_id, employer_mstr.name, 'N', NULL, employer_payers.employer_payer_id, " & "'', '', '', '', '', '' " & "FROM person_relationship pr, person per, employer_payers, person_employers, payer_mstr, employer_mstr, code_tables ct WHERE (pr.related_person_id = '" & SqlText(msPersonID) & "') and (per.person_id = pr.person_id)" & " and (per.person_id = person_employers.person_id) and (pr.delete_ind <> 'Y' or pr.delete_ind is null) and (employer_payers.employer_id = person_employers.employer_id) and (employer_mstr.employer_id = employer_payers.employer_id)" & " and (employer_payers.payer_id = payer_mstr.payer_id) and (ct.code = pr.relation_code and ct.code_type = 'relation') " & "and (employer_payers.delete_ind <> 'Y' or employer_payers.delete_ind is null) and ((pr.relation_code <> '21') and (pr.relation_code <> 'G8') or exists " & "(select pt.guar_id from patient pt where pt.person_id = '" & SqlText(msPersonID) & "'" & "and pt.guar_id = per.person_id)) "
                     .OrderBy = "Order by 2, 3, 4, 11 Desc, 12, 7"
@@ -784,7 +784,7 @@ Friend Class frmInsList
                                 ' Both ids must match the row's hidden columns 8 and 9 for the
                                 ' mark to apply.
                                 If masSQLData(1, lCol) = .TextMatrix(iRow_Renamed, 8, Nothing) And masSQLData(2, lCol) = .TextMatrix(iRow_Renamed, 9, Nothing) Then
-                                    .CellPictureAlign(iRow_Renamed, 1) = PictureHAlignments.pHAlign_Right
+                                    .CellPictureAlign(iRow_Renamed, 1) = PictureHAlignments.Right
                                     ' Clearing the picture marks the plan unavailable. This step
                                     ' only removes checks, so it must run after a load that sets
                                     ' them.
@@ -804,7 +804,7 @@ PROC_EXIT:
         Exit Sub
 
 PROC_ERR:
-        lRetVal = mcMisc.MMErrorMsg(Err, TypeName(Me), "SQL")
+        mcMisc.MMErrorMsg(Err, TypeName(Me), "SQL")
         GoTo PROC_EXIT
     End Sub
 	
@@ -826,7 +826,7 @@ PROC_ERR:
 
                 If (Trim(masSQLData(SQLDataColumns.EMPLOYER_ID, i)) = Nothing) Then
                     iPos = .AddTreeItem(RTrim(masSQLData(SQLDataColumns.PAYER_NAME, i)), iParent, 1)
-                    .CellPictureAlign(iPos, 1) = PictureHAlignments.pHAlign_Right
+                    .CellPictureAlign(iPos, 1) = PictureHAlignments.Right
                     .CellPicture(iPos, 1) = mpCheck
                     .CellText(iPos, 2) = masSQLData(SQLDataColumns.PLAN_NBR, i)
                     .CellText(iPos, 3) = masSQLData(SQLDataColumns.POLICY_NBR, i)
@@ -870,7 +870,7 @@ PROC_ERR:
                     If Trim(masSQLData(SQLDataColumns.PERSON_FLAG, i)) = "Y" Then
 
                         iPos = .AddTreeItem(RTrim(masSQLData(SQLDataColumns.PAYER_NAME, i)), iParent, 1)
-                        .CellPictureAlign(iPos, 1) = PictureHAlignments.pHAlign_Right
+                        .CellPictureAlign(iPos, 1) = PictureHAlignments.Right
                         .CellPicture(iPos, 1) = mpCheck
                         .CellText(iPos, 2) = masSQLData(SQLDataColumns.PLAN_NBR, i)
                         .CellText(iPos, 3) = masSQLData(SQLDataColumns.POLICY_NBR, i)
@@ -898,7 +898,7 @@ PROC_ERR:
                         End If
                     Else
                         iPos = .AddTreeItem(RTrim(masSQLData(SQLDataColumns.PAYER_NAME, i)) & " (" & RTrim(masSQLData(SQLDataColumns.EMP_NAME, i)) & ")", iParent, 1)
-                        .CellPictureAlign(iPos, 1) = PictureHAlignments.pHAlign_Right
+                        .CellPictureAlign(iPos, 1) = PictureHAlignments.Right
                         .CellPicture(iPos, 1) = mpCheck
                         .CellText(iPos, 2) = masSQLData(SQLDataColumns.PLAN_NBR, i)
                         .CellText(iPos, 3) = masSQLData(SQLDataColumns.POLICY_NBR, i)
@@ -930,7 +930,7 @@ PROC_ERR:
 		Exit Sub
 		
 PROC_ERR: 
-        Dim lRetVal As Short = mcMisc.MMErrorMsg(Err, TypeName(Me), "AllRelCheck")
+        Dim lRetVal As Short : mcMisc.MMErrorMsg(Err, TypeName(Me), "AllRelCheck")
 		
 	End Sub
 
@@ -999,37 +999,37 @@ PROC_ERR:
 
         menuOptions = New MITAREXPopupMenuList()
         With menuOptions
-            .AddItem("&New Insurance...", PopUpConstants.PUAddInsurance, True, mcSecurity.CheckModuleAddAccess(PermPosModule.Insurance), False)
+            .AddItem("&New Insurance...", PopUpConstants.PUAddInsurance, True, mcSecurity.CheckModuleAddAccess(PermPosModule.ngInsListingSecure), False)
             'If we are viewing this for person and not employer , Do not show the replace insurance option
             If meInsList = ZENREROInsurance.InsurancePersonEmployer.ngInsurancePersonEmployerModePerson Then
 
                 .AddItem("&Open Insurance Information...", PopUpConstants.PUModifyInsurance, True) '' Is settable
-                .ITEM(PopUpConstants.PUModifyInsurance).Enabled = bIsAnInsuranceRowSelected And mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance)
+                .ITEM(PopUpConstants.PUModifyInsurance).Enabled = bIsAnInsuranceRowSelected And mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure)
                 .AddItem("&Hide Insurance...", PopUpConstants.PURemoveInsurance, True) ' Is settable
-                .ITEM(PopUpConstants.PURemoveInsurance).Enabled = bIsAnInsuranceRowSelected And mcSecurity.CheckModuleDeleteAccess(PermPosModule.Insurance)
+                .ITEM(PopUpConstants.PURemoveInsurance).Enabled = bIsAnInsuranceRowSelected And mcSecurity.CheckModuleDeleteAccess(PermPosModule.ngInsListingSecure)
                 .AddItem(.mmSeparator, PopUpConstants.PUSeparator1, True, True, False)
                 .AddItem("&Authorization...", PopUpConstants.PUAuthorization, True) ' Is settable
                 .ITEM(PopUpConstants.PUAuthorization).Enabled = bIsAnInsuranceRowSelected _
-                    And mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance)
+                    And mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure)
                 .AddItem("Eligibility Inquiry...", PopUpConstants.PUEligibility, CBool(mcODBC.GetPracticePref(PreferenceKeyID.ePrefInsuranceESInterface, False)), _
-                  mcSecurity.CheckOperation(PermPosOperation.PracticeEligibilityInquiry), False)
+                  mcSecurity.CheckOperation(PermPosOperation.ngMCSEligibilityRqstSecure), False)
                 .AddItem("New Referral...", PopUpConstants.PUNewReferral, CBool(mcODBC.GetPracticePref(PreferenceKeyID.ePrefInsuranceESInterface, False)), _
-                  mcSecurity.CheckOperation(PermPosOperation.PracticeReferralNew), False)
+                  mcSecurity.CheckOperation(PermPosOperation.ngMCSReferralRqstSecure), False)
                 .AddItem("Referral History...", PopUpConstants.PUViewReferral, CBool(mcODBC.GetPracticePref(PreferenceKeyID.ePrefInsuranceESInterface, False)), _
-                  mcSecurity.CheckOperation(PermPosOperation.PracticeReferralHistory), False)
+                  mcSecurity.CheckOperation(PermPosOperation.ngMCSProviderHistReferralRqstSecure), False)
                 .AddItem(.mmSeparator, PopUpConstants.PUSeparator2, True, True, False)
                 .AddItem("&Promote Insurance", PopUpConstants.PUPromote, True, True, False) ' Is settable
-                .ITEM(PopUpConstants.PUPromote).Enabled = bIsAnInsuranceRowSelected And mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance)
+                .ITEM(PopUpConstants.PUPromote).Enabled = bIsAnInsuranceRowSelected And mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure)
                 .AddItem("D&emote Insurance", PopUpConstants.PUDemote, True, True, False) ' Is settable
-                .ITEM(PopUpConstants.PUDemote).Enabled = bIsAnInsuranceRowSelected And mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance)
+                .ITEM(PopUpConstants.PUDemote).Enabled = bIsAnInsuranceRowSelected And mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure)
             Else
-                .AddItem("&Open Insurance Information...", 0, False, mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance)) ''Is not settable
+                .AddItem("&Open Insurance Information...", 0, False, mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure)) ''Is not settable
                 .AddItem("&Hide Insurance", Nothing, True, True, True) ''Is Checked
 
                 If mclstRelations.ListIndex <> -1 Then
 
                     If (.ITEM(PopUpConstants.PURemoveInsurance).Enabled = False) Then
-                        .ITEM(PopUpConstants.PURemoveInsurance).Enabled = bRunEligBeanMC And mcSecurity.CheckModuleDeleteAccess(PermPosModule.Insurance)
+                        .ITEM(PopUpConstants.PURemoveInsurance).Enabled = bRunEligBeanMC And mcSecurity.CheckModuleDeleteAccess(PermPosModule.ngInsListingSecure)
                     End If
                     If (TypeOf (mclstRelations.CellPicture(mclstRelations.ListIndex, PayersListColumns.HIDDEN_COL)) Is MITAREXListBox.MITAREXNullImage) Then
                         .ITEM(PopUpConstants.PURemoveInsurance).Checked = False
@@ -1037,7 +1037,7 @@ PROC_ERR:
                         .ITEM(PopUpConstants.PURemoveInsurance).Checked = True
                     End If
                 Else
-                    .ITEM(PopUpConstants.PURemoveInsurance).Enabled = bRunAuthMCMenuOption And mcSecurity.CheckModuleDeleteAccess(PermPosModule.Insurance)
+                    .ITEM(PopUpConstants.PURemoveInsurance).Enabled = bRunAuthMCMenuOption And mcSecurity.CheckModuleDeleteAccess(PermPosModule.ngInsListingSecure)
                     .ITEM(PopUpConstants.PURemoveInsurance).Checked = False
                 End If
 
@@ -1046,7 +1046,7 @@ PROC_ERR:
                 If (mclstRelations.ListIndex = -1) Then
                     .AddItem("&Replace Insurance Information...", PopUpConstants.PUReplaceInsurance, False, True) '' Is settable
                 ElseIf (TypeOf (mclstRelations.CellPicture(mclstRelations.ListIndex, PayersListColumns.HIDDEN_COL)) Is MITAREXListBox.MITAREXNullImage) Then
-                    .AddItem("&Replace Insurance Information...", PopUpConstants.PUReplaceInsurance, True, mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance))
+                    .AddItem("&Replace Insurance Information...", PopUpConstants.PUReplaceInsurance, True, mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure))
 
                 Else
                     .AddItem("&Replace Insurance Information...", PopUpConstants.PUReplaceInsurance, True, False) '' Is settable
@@ -1146,7 +1146,7 @@ PROC_EXIT:
         menuOptions = Nothing
         Exit Sub
 PROC_ERR:
-        Dim lRetVal As Short = mcMisc.MMErrorMsg(Err, TypeName(Me), "BuildMenu")
+        Dim lRetVal As Short : mcMisc.MMErrorMsg(Err, TypeName(Me), "BuildMenu")
         GoTo PROC_EXIT
 
     End Sub
@@ -1231,7 +1231,7 @@ PROC_ERR:
                     'Record the replacement as a significant event
                     oLayer = mcSigEvents.MMLayers.Add(Nothing)
                     oEvents = oLayer.MMEvents
-                    oEvents.MMSourceIDs(SourceIDConstants.Person).ID = aRowData(1, lRow)
+                    oEvents.MMSourceIDs(SourceIDConstants.PersonID).ID = aRowData(1, lRow)
                     oEvent = oEvents.Add(Nothing)
                     With oEvent
                         .ID = EventIDConstants.InsuranceReplaced
@@ -1264,7 +1264,7 @@ PROC_EXIT:
         aRowData = Nothing
         Exit Sub
 PROC_ERR:
-        Dim lReturn As Short = mcMisc.MMErrorMsg(Err, TypeName(Me), "ReplaceEmployerInsurance")
+        Dim lReturn As Short : mcMisc.MMErrorMsg(Err, TypeName(Me), "ReplaceEmployerInsurance")
         GoTo PROC_EXIT
 
     End Sub
@@ -1307,7 +1307,7 @@ PROC_ERR:
 PROC_EXIT:
         Exit Sub
 PROC_ERR:
-        Dim lRetVal As Short = mcMisc.MMErrorMsg(Err, TypeName(Me), "GetSelectedPayerIDRelatedPersonID")
+        Dim lRetVal As Short : mcMisc.MMErrorMsg(Err, TypeName(Me), "GetSelectedPayerIDRelatedPersonID")
         GoTo PROC_EXIT
     End Sub
 	
@@ -1384,7 +1384,7 @@ PROC_ERR:
                 .ColumnWidth(10) = 0
                 .ColumnText(10) = "Employer ID"
 
-                .TreeLineStyle = ListboxTreeLineStyle.Tree_None
+                .TreeLineStyle = ListboxTreeLineStyle.treeNone
 
                 'Insurance listing may have been the parent
                 'Font for the record however that can't be defined
@@ -1419,15 +1419,15 @@ PROC_ERR:
             .CustomReorderColumns(Me.Name)
             .MultiBand = True
         End With
-        cmdPromote.Enabled = mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance)
-		cmdDemote.Enabled = mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance)
+        cmdPromote.Enabled = mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure)
+		cmdDemote.Enabled = mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure)
 
         SetTabOrder()
 PROC_EXIT:
 
         Exit Sub
 PROC_ERR:
-        Dim lReturn As Short = mcMisc.MMErrorMsg(Err, TypeName(Me), "InitForm")
+        Dim lReturn As Short : mcMisc.MMErrorMsg(Err, TypeName(Me), "InitForm")
         GoTo PROC_EXIT
 	End Sub
 	
@@ -1569,7 +1569,7 @@ PROC_EXIT:
         macTransTS = Nothing
         Exit Sub
 PROC_ERR:
-        lRetVal = mcMisc.MMErrorMsg(Err, TypeName(Me), "ReorderPayers")
+        mcMisc.MMErrorMsg(Err, TypeName(Me), "ReorderPayers")
         GoTo PROC_EXIT
 
     End Sub
@@ -1668,7 +1668,7 @@ PROC_EXIT:
         Exit Sub
 
 PROC_ERR:
-        lRetVal = mcMisc.MMErrorMsg(Err, TypeName(Me), "OpenInsMaint")
+        mcMisc.MMErrorMsg(Err, TypeName(Me), "OpenInsMaint")
         GoTo PROC_EXIT
 
     End Sub
@@ -1692,7 +1692,7 @@ PROC_EXIT:
         Exit Sub
 
 PROC_ERR:
-        Dim lRetVal As Short = mcMisc.MMErrorMsg(Err, TypeName(Me), "OpenAuthMaint")
+        Dim lRetVal As Short : mcMisc.MMErrorMsg(Err, TypeName(Me), "OpenAuthMaint")
         GoTo PROC_EXIT
     End Sub
 	
@@ -1762,7 +1762,7 @@ PROC_EXIT:
 		Exit Sub
 		
 PROC_ERR: 
-		lRetVal = mcMisc.MMErrorMsg(Err, TypeName(Me), "NewPayerList")
+		mcMisc.MMErrorMsg(Err, TypeName(Me), "NewPayerList")
 		' Let's continue...
 		GoTo PROC_EXIT
 		
@@ -1815,7 +1815,7 @@ PROC_EXIT:
 		Exit Sub
 		
 PROC_ERR: 
-		lRetVal = mcMisc.MMErrorMsg(Err, TypeName(Me), "NewEmpIns")
+		mcMisc.MMErrorMsg(Err, TypeName(Me), "NewEmpIns")
 		GoTo PROC_EXIT
 	End Sub
 	
@@ -1875,18 +1875,18 @@ PROC_ERR:
             ' Any other mode leaves .Mode unset.
             Select Case sMode
                 Case "E"
-                    .Mode = EligRefSearchType.MCEligibilityInquiry
+                    .Mode = EligRefSearchType.ngEligRefEligibility
                 Case "N"
-                    .Mode = EligRefSearchType.MCNonMCReferral
+                    .Mode = EligRefSearchType.ngEligRefNewReferral
                 Case "H"
-                    .Mode = EligRefSearchType.MCReferralHistory
+                    .Mode = EligRefSearchType.ngEligRefViewReferral
             End Select
             .Go()
         End With
 PROC_EXIT:
         Exit Sub
 PROC_ERR:
-        Dim lReturn As Short = mcMisc.MMErrorMsg(Err, TypeName(Me), "MMCallMCEligRef")
+        Dim lReturn As Short : mcMisc.MMErrorMsg(Err, TypeName(Me), "MMCallMCEligRef")
         GoTo PROC_EXIT
     End Sub
 	
@@ -1895,7 +1895,7 @@ PROC_ERR:
 
         If AreaType <> 5 Then Exit Sub
         If Button <> 1 Then Exit Sub
-        If Not mcSecurity.CheckModuleUpdateAccess(PermPosModule.Insurance) Then Exit Sub
+        If Not mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure) Then Exit Sub
 		
 		'open current item in add/remove insurance, but don't allow 'add payer'
 		With mclstRelations
@@ -1923,7 +1923,7 @@ PROC_ERR:
 PROC_EXIT: 
 		Exit Sub
 PROC_ERR: 
-        Dim lRetVal As Short = mcMisc.MMErrorMsg(Err, TypeName(Me), "lstRelations_DblClick")
+        Dim lRetVal As Short : mcMisc.MMErrorMsg(Err, TypeName(Me), "lstRelations_DblClick")
         GoTo PROC_EXIT
 
     End Sub
@@ -1951,7 +1951,7 @@ PROC_ERR:
              "' and person_id = '" & SqlText(insuranceDetail.PersonID) & "'"
             MtTrans.VarColumns = "def_cob"
             MtTrans.Vars(1) = CStr(def_cob)
-            MtTrans.VarFormat(1) = TransTypeFormat.Number
+            MtTrans.VarFormat(1) = TransTypeFormat.mmFormatInt
             MtTrans.Signature = SignatureFormat.All
             MtTrans.GenSQL = True
 
@@ -2002,7 +2002,7 @@ PROC_ERR:
                     ' Each qualifying row gets its list position as def_cob, so row 3 gets 3.
                     MtTrans.Vars(1) = CStr(i)
 
-                    MtTrans.VarFormat(1) = TransTypeFormat.Number
+                    MtTrans.VarFormat(1) = TransTypeFormat.mmFormatInt
                     MtTrans.Signature = SignatureFormat.All
                     MtTrans.GenSQL = True
 
@@ -2027,7 +2027,7 @@ PROC_EXIT:
         macTransTS = Nothing
         Exit Sub
 PROC_ERR:
-        iCurIndex = mcMisc.MMErrorMsg(Err, TypeName(Me), "Reorderdef_cob")
+        mcMisc.MMErrorMsg(Err, TypeName(Me), "Reorderdef_cob")
         GoTo PROC_EXIT
     End Sub
     ''' <summary>
@@ -2114,7 +2114,7 @@ PROC_ERR:
                 mclstRelations.Clear()
                 mclstRelations.BulkUpdate = True
                 With mclstRelations
-                    iNewIndex = .AddTreeItem("Patient", 0)
+                    iNewIndex = .AddTreeItem("Patient", 0, 0)
                     .CellPicture(iNewIndex, PayersListColumns.PAYER_ID_COL) = pPerson
                     ' When any self entries exist, item 0 is one of them, because the first
                     ' query's rows come first.
@@ -2132,7 +2132,7 @@ PROC_ERR:
                             If insuranceDetail.EmployerId = Nothing Then
                                 iItemIndex = .AddTreeItem(insuranceDetail.PayerName, iNewIndex, 1)
                                 .CellPicture(iItemIndex, 1) = mpCheck
-                                .CellPictureAlign(iItemIndex, 1) = PictureHAlignments.pHAlign_Right
+                                .CellPictureAlign(iItemIndex, 1) = PictureHAlignments.Right
                                 .CellText(iItemIndex, 2) = insuranceDetail.PlanNumber
                                 .CellText(iItemIndex, 3) = insuranceDetail.PolicyNumber
                                 .CellText(iItemIndex, 4) = insuranceDetail.GroupName
@@ -2163,7 +2163,7 @@ PROC_ERR:
                                 If insuranceDetail.PersonFlag = "Y" Then
                                     iItemIndex = .AddTreeItem(insuranceDetail.PayerName, iNewIndex, 1)
                                     .CellPicture(iItemIndex, 1) = mpCheck
-                                    .CellPictureAlign(iItemIndex, 1) = PictureHAlignments.pHAlign_Right
+                                    .CellPictureAlign(iItemIndex, 1) = PictureHAlignments.Right
                                     .CellText(iItemIndex, 2) = insuranceDetail.PlanNumber
                                     .CellText(iItemIndex, 3) = insuranceDetail.PolicyNumber
                                     .CellText(iItemIndex, 4) = insuranceDetail.GroupName
@@ -2190,7 +2190,7 @@ PROC_ERR:
                                 Else
                                     iItemIndex = .AddTreeItem(insuranceDetail.PayerName & " (" & insuranceDetail.EmployerName & ")", iNewIndex, 1)
                                     .CellPicture(iItemIndex, 1) = mpCheck
-                                    .CellPictureAlign(iItemIndex, 1) = PictureHAlignments.pHAlign_Right
+                                    .CellPictureAlign(iItemIndex, 1) = PictureHAlignments.Right
                                     .CellText(iItemIndex, 2) = insuranceDetail.PlanNumber
                                     .CellText(iItemIndex, 3) = insuranceDetail.PolicyNumber
                                     .CellText(iItemIndex, 4) = insuranceDetail.GroupName
@@ -2227,7 +2227,7 @@ PROC_ERR:
                 If selfInsList.Count <= 0 Then
                     mclstRelations.Clear()
                     With mclstRelations
-                        iNewIndex = .AddTreeItem("Patient", 0)
+                        iNewIndex = .AddTreeItem("Patient", 0, 0)
                         .CellPicture(0, PayersListColumns.PAYER_ID_COL) = pPerson
                         .ItemDataString(0) = msPersonID
                     End With
@@ -2245,7 +2245,7 @@ PROC_ERR:
                     ' person attach under iAddPositionAt.
                     If insuranceDetail.PersonID <> smallcase Then
                         With mclstRelations
-                            iNewIndex = .AddTreeItem(RTrim(insuranceDetail.PayerLastName) + ", " + RTrim(insuranceDetail.PayerFirstName) + " " + RTrim(insuranceDetail.PayerMiddleName) & " " & "(" & RTrim(insuranceDetail.PayerRelation) & ")", 0)
+                            iNewIndex = .AddTreeItem(RTrim(insuranceDetail.PayerLastName) + ", " + RTrim(insuranceDetail.PayerFirstName) + " " + RTrim(insuranceDetail.PayerMiddleName) & " " & "(" & RTrim(insuranceDetail.PayerRelation) & ")", 0, 0)
                             .CellPicture(iNewIndex, 0) = pPerson
                             .ItemDataString(iNewIndex) = RTrim(insuranceDetail.PersonID)
                             iAddPositionAt = iNewIndex
@@ -2299,7 +2299,7 @@ PROC_ERR:
 
                 If (Trim(ins.EmployerId) = Nothing) Then
                     iNewIndex = .AddTreeItem(RTrim(ins.PayerName), iParent, 1)
-                    .CellPictureAlign(iNewIndex, 1) = PictureHAlignments.pHAlign_Right
+                    .CellPictureAlign(iNewIndex, 1) = PictureHAlignments.Right
                     .CellPicture(iNewIndex, 1) = mpCheck
                     .CellText(iNewIndex, 2) = ins.PlanNumber
                     .CellText(iNewIndex, 3) = ins.PolicyNumber
@@ -2348,7 +2348,7 @@ PROC_ERR:
                 Else
                     If Trim(ins.PersonFlag) = "Y" Then
                         iNewIndex = .AddTreeItem(RTrim(ins.PayerName), iParent, 1)
-                        .CellPictureAlign(iNewIndex, 1) = PictureHAlignments.pHAlign_Right
+                        .CellPictureAlign(iNewIndex, 1) = PictureHAlignments.Right
                         .CellPicture(iNewIndex, 1) = mpCheck
                         .CellText(iNewIndex, 2) = ins.PlanNumber
                         .CellText(iNewIndex, 3) = ins.PolicyNumber
@@ -2375,7 +2375,7 @@ PROC_ERR:
                         End If
                     Else
                         iNewIndex = .AddTreeItem(RTrim(ins.PayerName) & " (" & RTrim(ins.EmployerName) & ")", iParent, 1)
-                        .CellPictureAlign(iNewIndex, 1) = PictureHAlignments.pHAlign_Right
+                        .CellPictureAlign(iNewIndex, 1) = PictureHAlignments.Right
                         .CellPicture(iNewIndex, 1) = mpCheck
                         .CellText(iNewIndex, 2) = ins.PlanNumber
                         .CellText(iNewIndex, 3) = ins.PolicyNumber
@@ -2405,7 +2405,7 @@ PROC_ERR:
 
         Exit Sub
 PROC_ERR:
-        Dim lRetVal As Short = mcMisc.MMErrorMsg(Err, TypeName(Me), "AllRelCheckFromList")
+        Dim lRetVal As Short : mcMisc.MMErrorMsg(Err, TypeName(Me), "AllRelCheckFromList")
 
     End Sub
 
@@ -2423,7 +2423,7 @@ PROC_ERR:
             ' The final position number replaces the parked value, for example 10000 goes back to
             ' 1.
             MtTrans.Vars(1) = ins.Cob
-            MtTrans.VarFormat(1) = TransTypeFormat.Number
+            MtTrans.VarFormat(1) = TransTypeFormat.mmFormatInt
             MtTrans.Signature = SignatureFormat.All
             MtTrans.GenSQL = True
             Dim iCurIndex1 As Integer = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mtTrans))

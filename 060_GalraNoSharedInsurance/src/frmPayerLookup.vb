@@ -137,7 +137,7 @@ Partial Friend Class frmPayerLookup
 
 #Region " Control Events "
     Private Sub cboFinClass_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboFinClass.ClickEvent
-        mcEventSettings.UseObject(cboFinClass, EventAction.Click)
+        mcEventSettings.UseObject(cboFinClass, EventAction.ngEAClickCombo)
     End Sub
 
     Private Sub cboFinClass_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboFinClass.CloseUp
@@ -146,7 +146,7 @@ Partial Friend Class frmPayerLookup
 
     Private Sub cboFinClass_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboFinClass.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboFinClass, EventAction.KeyDown)
+            mcEventSettings.UseObject(cboFinClass, EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
@@ -155,7 +155,7 @@ Partial Friend Class frmPayerLookup
     End Sub
 
     Private Sub cboInsType_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboInsType.ClickEvent
-        mcEventSettings.UseObject(cboInsType, EventAction.Click)
+        mcEventSettings.UseObject(cboInsType, EventAction.ngEAClickCombo)
     End Sub
 
     Private Sub cboInsType_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboInsType.CloseUp
@@ -164,7 +164,7 @@ Partial Friend Class frmPayerLookup
 
     Private Sub cboInsType_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboInsType.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboInsType, EventAction.KeyDown)
+            mcEventSettings.UseObject(cboInsType, EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
@@ -173,7 +173,7 @@ Partial Friend Class frmPayerLookup
     End Sub
 
     Private Sub cboState_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboState.ClickEvent
-        mcEventSettings.UseObject(cboState, EventAction.Click)
+        mcEventSettings.UseObject(cboState, EventAction.ngEAClickCombo)
     End Sub
 
     Private Sub cboState_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboState.CloseUp
@@ -182,7 +182,7 @@ Partial Friend Class frmPayerLookup
 
     Private Sub cboState_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboState.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboState, EventAction.KeyDown)
+            mcEventSettings.UseObject(cboState, EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
@@ -191,7 +191,7 @@ Partial Friend Class frmPayerLookup
     End Sub
 
     Private Sub cboType_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboType.ClickEvent
-        mcEventSettings.UseObject(cboType, EventAction.Click)
+        mcEventSettings.UseObject(cboType, EventAction.ngEAClickCombo)
     End Sub
 
     Private Sub cboType_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboType.CloseUp
@@ -200,7 +200,7 @@ Partial Friend Class frmPayerLookup
 
     Private Sub cboType_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboType.KeyDownEvent
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
-            mcEventSettings.UseObject(cboType, EventAction.KeyDown)
+            mcEventSettings.UseObject(cboType, EventAction.ngEADownArrowCombo)
         End If
     End Sub
 
@@ -250,7 +250,7 @@ Partial Friend Class frmPayerLookup
         ' no criteria selected.
         ClearCriteria()
 
-        mcPlaybook.MMStatusMsg(StatusMsgCalls.ngResetMsg)
+        mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         mbFormLoaded = True
         System.Windows.Forms.Application.DoEvents()
@@ -314,13 +314,13 @@ Partial Friend Class frmPayerLookup
         If mclstListing.ListCount = 0 Then Exit Sub
 
         ' Only allow a sort to occur if the user clicks on a column label.
-        If ColNum >= ngPrevColumn AndAlso AreaType = MITAREXListBox.ColHeadingText Then
+        If ColNum >= ngPrevColumn AndAlso AreaType = ListBoxAreaType.constColumn Then
             SortList(ColNum)
         End If
     End Sub
     Private Sub lstListing_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstListing.ItemDblClick
 
-        If AreaType <> MITAREXListBox.ListMatrix Then Exit Sub
+        If AreaType <> ListBoxAreaType.constText Then Exit Sub
 
         ' Select the item and fill in the appropriate controls on
         ' the form.
@@ -522,8 +522,8 @@ Partial Friend Class frmPayerLookup
                     .FormatCol(9) = 12
                     ' The row limit comes from a user preference. A value that CInt cannot convert
                     ' raises an error and ends up at Trap.
-                    .MaxRecords = CInt(mcODBC.GetUserPref(App.PreferenceKeyID.NGGetCommBoxUserPref))
-                    If mcODBC.GetEnterprisePref(App.EnterprisePreferenceKeyID.ngPayerFilter) Then
+                    .MaxRecords = CInt(mcODBC.GetUserPref(Epm.Components.App.PreferenceKeyID.NGGetCommBoxUserPref))
+                    If mcODBC.GetEnterprisePref(Epm.Components.App.EnterprisePreferenceKeyID.ngPayerFilter) Then
                         ' SetWhere always returns a WHERE clause that ends with the delete_ind
                         ' test, so appending " and ..." here always gives valid SQL. Single quotes
                         ' in the practice id are doubled.
@@ -554,7 +554,7 @@ Partial Friend Class frmPayerLookup
                     RetVal = mcMisc.ShowMessageBox("No records were found!", MsgBoxStyle.Information)
                 End If
 
-                mcPlaybook.MMStatusMsg(StatusMsgCalls.ngResetMsg)
+                mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady)
 
         End Select
 
@@ -659,10 +659,10 @@ Trap:
                 If iPrevCol = 0 Then iPrevCol = ngPayerName
                 ' Set correct picture & sort direction
                 If .ColumnPicture(iPrevCol).Equals(pSortAsc) Then
-                    .SortDependents(-1, mclstListing.SortColumn(iPrevCol), MITAREXListBox.NGSortAscending)
+                    .SortDependents(-1, mclstListing.SortColumn(iPrevCol), ListBoxSort.sortAscending)
                     .ColumnPicture(iPrevCol) = pSortAsc
                 Else
-                    .SortDependents(-1, mclstListing.SortColumn(iPrevCol), MITAREXListBox.NGSortDescending)
+                    .SortDependents(-1, mclstListing.SortColumn(iPrevCol), ListBoxSort.sortDescending)
                     .ColumnPicture(iPrevCol) = pSortDesc
                 End If
             Else
@@ -672,11 +672,11 @@ Trap:
                 If ColNum > 0 Then
                     If .ColumnPicture(ColNum).Equals(pSortAsc) Then
                         .ColumnPicture(iPrevCol) = Nothing
-                        .SortDependents(-1, mclstListing.SortColumn(ColNum), MITAREXListBox.NGSortDescending)
+                        .SortDependents(-1, mclstListing.SortColumn(ColNum), ListBoxSort.sortDescending)
                         .ColumnPicture(ColNum) = pSortDesc
                     Else
                         .ColumnPicture(iPrevCol) = Nothing
-                        .SortDependents(-1, mclstListing.SortColumn(ColNum), MITAREXListBox.NGSortAscending)
+                        .SortDependents(-1, mclstListing.SortColumn(ColNum), ListBoxSort.sortAscending)
                         .ColumnPicture(ColNum) = pSortAsc
                     End If
                     iPrevCol = ColNum
@@ -768,24 +768,24 @@ Trap:
         If cboState.ListIndex > -1 Then
             If HasCriteria = True Then SearchStr = SearchStr & " AND "
             ' Single quotes in the state code are doubled before it goes into the SQL.
-            SearchStr = SearchStr & " state = '" & Replace(Convert.ToString(mcMisc.MMGetCurrentComboValue(cboState, MITAREXComboEx.ComboData, cboState.ListIndex)), "'", "''") & "'"
+            SearchStr = SearchStr & " state = '" & Replace(Convert.ToString(mcMisc.MMGetCurrentComboValue(cboState, 1, cboState.ListIndex)), "'", "''") & "'"
             HasCriteria = True
         End If
 
         ' add parsing for codelist multicolumn combos
         If cboType.Text <> vbNullString Then
             If HasCriteria = True Then SearchStr = SearchStr & " AND "
-            SearchStr = SearchStr & mcODBC.DBBuildMultiSelectSQL("claim_type", cboType)
+            SearchStr = SearchStr & mcODBC.DBBuildMultiSelectSQL("claim_type", cboType, 1)
             HasCriteria = True
         End If
         If cboFinClass.Text <> vbNullString Then
             If HasCriteria Then SearchStr = SearchStr & " AND "
-            SearchStr = SearchStr & mcODBC.DBBuildMultiSelectSQL("financial_class", cboFinClass)
+            SearchStr = SearchStr & mcODBC.DBBuildMultiSelectSQL("financial_class", cboFinClass, 1)
             HasCriteria = True
         End If
         If cboInsType.Text <> vbNullString Then
             If HasCriteria Then SearchStr = SearchStr & " AND "
-            SearchStr = SearchStr & mcODBC.DBBuildMultiSelectSQL("ins_type", cboInsType)
+            SearchStr = SearchStr & mcODBC.DBBuildMultiSelectSQL("ins_type", cboInsType, 1)
             HasCriteria = True
         End If
 
@@ -844,10 +844,10 @@ Trap:
 
             'set style of tooltips in order of appearance
             'make first column not clickable (style 0)
-            .ColumnStyle(ngIcon) = 0 + MITAREXListBox.NGNoClick
+            .ColumnStyle(ngIcon) = 0 + ColumnStylesEx.NGNoClick
 
             ' These columns do not respond to clicks, so their headers cannot start a sort.
-            .ColumnStyle(ngPayerID) = 0 + MITAREXListBox.NGNoClick
+            .ColumnStyle(ngPayerID) = 0 + ColumnStylesEx.NGNoClick
 
             .SetHeader()
             .AutoRespond = False

@@ -4,6 +4,10 @@ Module modInsurance
     ' Private Constants
     Private Const mmRequiredPath As String = "C:\GalraNo\"
 
+    ' The status frmAMIns hands back: 3006 when the add is cancelled, 3011 once the policy is saved.
+    Public Const NGStatusCanceled As Short = 3006
+    Public Const NGStatusAppended As Short = 3011
+
     ''' <summary>
     ''' Shared by every instance in the process. The value set last wins.
     ''' </summary>

@@ -59,7 +59,7 @@ Module modODBCLayer
                 Exit Function
             End If
             InitODBC = True
-            oMisc.LoadZendeZaINICache()
+            oMisc.LoadMicroMedINICache()
         Else
             errCode = oODBC.DBInitDSN(gsDSN, gsDBUser, gsDBPassword)
             If errCode <> -1 Then

@@ -55,7 +55,7 @@ Partial Public Class MITAREXComboEx
 
 	Private mbVisible As Boolean = True
 
-	Private mbProcessing As Boolean = False
+	Public mbProcessing As Boolean = False
 
 	Private mbProcessed As Boolean = False
 

@@ -526,6 +526,16 @@ Partial Public Class MITAREXComboEx
         MRUDropDownCombo = 3
         ' Another version's name (100 EligibilityReferral): a list the user picks from without typing.
         ComboList = DropDownList
+        ' Another version's names (184 ReportLibrary); a checked list has no counterpart here.
+        NG_DROP_DOWN_LIST = DropDownList
+        CheckList = 18401
+        ' Another version's names (229 ReportsFilter).
+        cboDropdownList = DropDownList
+        ' Person lookup (094): names its screens use.
+        GrandeTextFill = 9401
+        GrandeTextFill_AutoComplete = 9402
+        StandardCombo = DropDownCombo
+        TextList = 9403
     End Enum
 
 

@@ -108,6 +108,26 @@ Public Class MITAREXPanel
         NoneBevel = 0
         ' Another version's name (100 EligibilityReferral, 229 ReportsFilter).
         None = NoneBevel
+        ' Another version's names (229 ReportsFilter).
+        bvNone = NoneBevel
+        bvsNone = NoneBevel
+        ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+        Raised = 9801
+        Flat = 9802
+    End Enum
+
+    ' The designer values the insurance screens (060 Insurance) give FloodType and
+    ' PictureBackgroundStyle; both properties keep no value.
+    Public Enum FloodSettings
+        None = 0
+    End Enum
+
+    Public Enum PictureStyle
+        Tiled = 9801
+    End Enum
+
+    Public Enum PictureBackgroundStyles
+        pcBkgStyleNone = 0
     End Enum
 
     <ComponentModel.Browsable(False)> _
@@ -127,6 +147,11 @@ Public Class MITAREXPanel
         Set(ByVal Value As String)
         End Set
     End Property
+
+    ' Another version's names for PictureBackgroundStyle (229 ReportsFilter).
+    Public Enum BackgroundStyle
+        Tiled = 9901
+    End Enum
 
     Public Property PictureBackgroundStyle() As Integer
         Get

@@ -34,4 +34,15 @@ Public Class MITAREXSpinner
             Me.Value = Math.Min(Maximum, Math.Max(Minimum, CDec(Val(Value))))
         End Set
     End Property
+
+    ' The older spin control's name: True stops typing in the box, the arrows still step the value.
+    <System.ComponentModel.Browsable(False)> _
+    Public Property LockEdit() As Boolean
+        Get
+            Return Me.ReadOnly
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.ReadOnly = Value
+        End Set
+    End Property
 End Class

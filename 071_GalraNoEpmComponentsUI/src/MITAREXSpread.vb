@@ -4587,6 +4587,8 @@ Partial Public Class MITAREXSpread
     End Enum
     Public Enum TypeDateFormatConstants
         TypeDateFormatMMDDYY = 0
+        ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+        SS_CELL_TYPE_DATE_FORMAT_LONG_DATE = 9801
     End Enum
 
 #End Region

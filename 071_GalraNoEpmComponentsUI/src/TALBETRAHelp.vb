@@ -13,6 +13,9 @@ Public Class TALBETRAHelp
     Public Enum HelpMode
         ngTitleEnabled = 0
         ngTitleDisabled = 1
+        ' Person lookup (094): names its screens use.
+        AddTitle = 9401
+        InitForm = 9402
     End Enum
 
     ' Another version's modes (100 EligibilityReferral): the help text viewed, or edited.
@@ -21,6 +24,20 @@ Public Class TALBETRAHelp
         eEdit = 1
     End Enum
 
+    ' The display mode the insurance screens (060 Insurance) give Mode; no mode above stands for it.
+    Public Enum DisplayMode
+        CollapsedText = 9801
+    End Enum
+
+
+    ' Other versions' mode names (094 PersonLookup). Mode 0 alone keeps the title band (see Go).
+    Public Enum HelpModes
+        ListBoxHelp = 9401
+        Warning = 9402
+    End Enum
+    Public Enum Modes
+        One = 9403
+    End Enum
     Public Sub New()
         InitializeComponent()
         SetStyle(ControlStyles.Selectable, False)
@@ -146,3 +163,11 @@ Public Class TALBETRAHelp
         lblTitle.Text = msTitleText
     End Sub
 End Class
+
+' Other versions' TALBETRAHelp modes (094 PersonLookup designers).
+Public Enum NGEPMModeConstants
+    ngSimpleHtml = 9404
+End Enum
+Public Enum TALBETRAHelpMode
+    NONE = 9405
+End Enum

@@ -10,6 +10,10 @@ Public Class NGSearchDialogs
     Public Enum RETURN_MODE
         ngReturnData = 0
         ngReturnSQL = 1
+        ' Another version's modes (184 ReportLibrary), no counterpart here.
+        MULTI_SELECT = 18401
+        ctlReturnRecordset = 18402
+        _xml = 18403
     End Enum
 
     'local variable(s) to hold property value(s)

@@ -8,6 +8,10 @@ Imports NGSearchDialogs = GalraNo.[Shared].Interfaces.Searches
 ''' mcDBClient is public, so it can also be assigned directly without the null check in Init.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("SearchAllergy_NET.SearchAllergy")> Public Class SearchAllergy
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
     Private mvarSearchReturnMode As NGSearchDialogs.RETURN_MODE
     Private mbHideCancel As Boolean
     Private msConnStr As String

@@ -9,6 +9,10 @@ Imports VB = Microsoft.VisualBasic
 ''' classes. The form receives only the client, XML, return mode and cancel flag.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("SearchDiagStatus_NET.SearchDiagStatus")> Public Class SearchDiagStatus
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
 
     Private mvarConnectionString As String
     Private mvarRetXML As String

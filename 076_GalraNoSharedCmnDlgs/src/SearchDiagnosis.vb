@@ -9,6 +9,10 @@ Imports VB = Microsoft.VisualBasic
 ''' the client, XML, return mode and cancel flag.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("SearchDiagnosis_NET.SearchDiagnosis")> Public Class SearchDiagnosis
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
 
     Private mvarConnectionString As String
     Private mvarRetXML As String

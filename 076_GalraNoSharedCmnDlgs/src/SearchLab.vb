@@ -9,6 +9,10 @@ Imports GalraNo.[Shared].Searches
 ''' Wrapper over frmLabs. It adds an order type, which Show hands to the form before Init.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("SearchLab_NET.SearchLab")> Public Class SearchLab
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
 
     Private mvarConnectionString As String
     Private mvarRetXML As String 'local copy

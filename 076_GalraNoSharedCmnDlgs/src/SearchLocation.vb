@@ -8,6 +8,10 @@ Imports VB = Microsoft.VisualBasic
 ''' Wrapper over frmLocations. It adds a locations string that is handed to the form on each Show.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("SearchLocation_NET.SearchLocation")> Public Class SearchLocation
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
 
     Private mvarConnectionString As String
     Private mvarRetXML As String

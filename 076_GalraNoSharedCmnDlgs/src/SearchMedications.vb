@@ -10,6 +10,10 @@ Imports VB = Microsoft.VisualBasic
 ''' otherwise. Some settings apply to only one of them.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("SearchMedications_NET.SearchMedications")> Public Class SearchMedications
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
 
     Private mvarSearchReturnMode As NGSearchDialogs.RETURN_MODE
     Private mbHideCancel As Boolean

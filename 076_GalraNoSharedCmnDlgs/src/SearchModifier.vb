@@ -7,6 +7,10 @@ Imports VB = Microsoft.VisualBasic
 ''' Wrapper over frmModifier. SearchType chooses which list the one dialog searches.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("SearchModifier_NET.SearchModifier")> Public Class SearchModifier
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
 
     Private mvarConnectionString As String
     Private mvarRetXML As String 'local copy
@@ -31,6 +35,8 @@ Imports VB = Microsoft.VisualBasic
         VaccineDisplayName
         VFCReasons 'Added at Merge 6.17 / Item# 742 --- VFC Eligibility Coverage Reason Table (V_IMM_ELGBTY_RSN)
         RiskLevel
+        ' Another version's search (184 ReportLibrary, its risk level lookup), no counterpart here.
+        sdStringSearch = 18401
     End Enum
     ''' <summary>
     ''' Stays Modifier unless SearchType is set. The property is write-only.

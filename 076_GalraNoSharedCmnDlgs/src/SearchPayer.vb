@@ -8,6 +8,10 @@ Imports VB = Microsoft.VisualBasic
 ''' The form receives only the client, XML, return mode and cancel flag.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("SearchPayer_NET.SearchPayer")> Public Class SearchPayer
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
 
     Private mvarConnectionString As String
     Private mvarRetXML As String

@@ -8,6 +8,10 @@ Imports VB = Microsoft.VisualBasic
 ''' classes. Only the client, XML, return mode and cancel flag reach the form.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("SearchProcedure_NET.SearchProcedure")> Public Class SearchProcedure
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
 
     Private mvarConnectionString As String
     Private mvarRetXML As String 'local copy

@@ -6,6 +6,10 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 <ProgId("SearchProviders_NET.SearchProviders")> _
 Public Class SearchProviders
+    ' Another version's return mode (184 ReportLibrary), no counterpart in RETURN_MODE.
+    Public Enum SearchReturnModeDialog
+        [Single] = 18404
+    End Enum
 
     '-- Local Instance Variables.
     Private mvarPractices As Practices

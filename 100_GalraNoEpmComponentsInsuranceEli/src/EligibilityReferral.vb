@@ -7,6 +7,10 @@ Public Enum EligRefSearchType
     ngEligRefEligibility = 1
     ngEligRefViewReferral = 2
     ngEligRefClaimStatus = 3
+    ' Person lookup (094): names its screens use.
+    ER_SearchEligibility = ngEligRefEligibility
+    ER_SearchGalraNo = 9401
+    ER_SearchPayerList = 9402
 End Enum
 ''' <summary>
 ''' Pass this parameter to the

@@ -9,4 +9,8 @@ Public Enum SessionAlertsSourceType
     mmSourceTask = 5
     mmSourceChargeEntry = 6
     mmSourcePaymentEntry = 7
+    ' Person lookup (094): names its screens use.
+    ApptSchedulingPerson = 9401
+    Demographic = 9402
+    PersonLookup = 9403
 End Enum

@@ -1,7 +1,7 @@
 ''' <summary>
-''' Values run 1 to 9 with 8 unassigned, and 0 names no member. A ReportFilterType left at its
-''' default therefore holds 0 and matches none of these cases. A new member should take 8 or a
-''' number above 9 so existing values keep their meaning.
+''' Values run 1 to 15, and 0 names no member. A ReportFilterType left at its default therefore
+''' holds 0 and matches none of these cases. A new member should take a number above 15 so
+''' existing values keep their meaning.
 ''' </summary>
 Public Enum ReportFilterType
     mmReportNoFilterType = 1
@@ -12,10 +12,18 @@ Public Enum ReportFilterType
     mmReportCharType = 6
     mmReportDecimalType = 7
     ''' <summary>
-    ''' DateTime is 9, not 8. Enum.IsDefined returns False for 8, and a Select Case over this
-    ''' type never sees 8 from a named member.
+    ''' DateTime is 9, not 8; 8 is Age.
     ''' </summary>
     mmReportDateTimeType = 9
+    ' Another version's names (184 ReportLibrary): Age takes 8, the code of 184
+    ' ZALRONIXColumn.FieldType.Age_Field; the others have no counterpart here.
+    Age = 8
+    Memo = 10
+    ComboBox = 11
+    Sequence = 12
+    ComputedNumeric = 13
+    ridRptFilterTypeAmt = 14
+    ridRptFilterTypeGeneralLedger = 15
 End Enum
 
 ''' <summary>
@@ -37,6 +45,17 @@ Public Enum ReportFilter
     mmReportIN = 9
     mmReportNotIN = 10
     mmReportContains = 11
+    ' Another version's operator (184 ReportLibrary), no counterpart here.
+    NotLike = 12
+    ' Another version's names (229 ReportsFilter).
+    NoValue = mmReportNoFilter
+    Equal = mmReportEqual
+    Unequal = mmReportNotEqual
+    GreaterThan = mmReportGreater
+    LessThan = mmReportLess
+    [Like] = mmReportLike
+    Between = mmReportBetween
+    FILTER_BETWEEN = mmReportBetween
 End Enum
 
 ''' <summary>
@@ -463,6 +482,17 @@ Public Enum ReportTempTbls
     mmSimPriceTemplateLibTempTbl = 113 ' drill down on Sim Price Template
     mmMDAnesProvTempTbl = 114 ' Supervising Phys report
     mmEncMDAnesProvTempTbl = 115 ' Supervising Phys report
+    ' Another version's names (229 ReportsFilter).
+    eTLLocationGroupings1 = mmLocationSubgrouping1TempTbl
+    eTLLocationGroupings2 = mmLocationSubgrouping2TempTbl
+    eTLProviderGroupings1 = mmProviderSubgrouping1TempTbl
+    eTLProviderGroupings2 = mmProviderSubgrouping2TempTbl
+    eTLPayerGroupings1 = mmPayerSubGrouping1TempTbl
+    eTLPayerGroupings2 = mmPayerSubGrouping2TempTbl
+    eTLReasonGroupings1 = mmReasonCodeSubgrouping1TempTbl
+    eTLReasonGroupings2 = mmReasonCodeSubgrouping2TempTbl
+    eTLTaskGroupings1 = mmTaskSubGrouping1TempTbl
+    eTLTaskGroupings2 = mmTaskSubGrouping2TempTbl
 End Enum
 
 ''' <summary>

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Members start at 1, so 0 is not a named level. A new MITAREXRptProperties leaves its level at
-''' 0 until ReportLevel is assigned.
+''' A new MITAREXRptProperties leaves its level at 0 (NotApplicable) until ReportLevel is
+''' assigned.
 ''' </summary>
 Public Enum ReportLevelOfDetail
     RptLineItemDetail = 1
@@ -10,6 +10,9 @@ Public Enum ReportLevelOfDetail
     RptChartDetail = 5
     RptClaimImportDetail = 6
     RptUnappliedAmtDetail = 7
+    ' Another version's levels (184 ReportLibrary): none set yet, and a patient report.
+    NotApplicable = 0
+    Patient = 18401
 End Enum
 
 ''' <summary>

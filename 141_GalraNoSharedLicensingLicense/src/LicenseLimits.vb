@@ -189,6 +189,10 @@ Public Enum Product
     Rts = 9601
     ' The in-patient clinical product, checked beside the clinical one (113 BusinessModel).
     InPatientEMR
+    ' Person lookup (094): names its screens use.
+    Insurance_Node = 9401
+    ngCharting = 9402
+    ngDocuSys = 9403
 End Enum
 
 Public Enum LimitType

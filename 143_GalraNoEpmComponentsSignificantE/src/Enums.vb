@@ -289,6 +289,40 @@ Public Enum EventIDConstants
 	mmEventTypeTransactionAdded = 302
 	mmEvntIDBatchTransRecSourceModf = 303
 	PAYMENTPROCESSINGEVENTSETTINGS = 307
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    InsuranceReplaced = 9801
+	' Person lookup (094): names its screens use.
+	evtscripted_CND_1_value = 9401
+	evtscripted_CND_2_value = 9402
+	evtscripted_CND_3_value = 9403
+	evtscripted_CND_4_value = 9404
+	evtscripted_CND_5_value = 9405
+	evtscripted_CND_6_value = 9406
+	evtscripted_CND_7_value = 9407
+	evtscripted_CND_8_value = 9408
+	gcAdvAudit = 9409
+	gcDef10Chg = 9410
+	gcDef11Chg = 9411
+	gcDef12Chg = 9412
+	gcDef13Chg = 9413
+	gcDef14Chg = 9414
+	gcDef1Chg = 9415
+	gcDef2Chg = 9416
+	gcDef3Chg = 9417
+	gcDef4Chg = 9418
+	gcDef5Chg = 9419
+	gcDef6Chg = 9420
+	gcDef7Chg = 9421
+	gcDef8Chg = 9422
+	gcDef9Chg = 9423
+	gcPatStatChg = 9424
+	gcPHIChg = 9425
+	gcPMDupeIgnore = 9426
+	lRelationshipDeleted = 9427
+	ngAdvAuditPersonSupport = 9428
+	PatientAddressChanged = 9429
+	PersonPatientLookupCriteria = 9430
+	PrivacyNoticeModified = 9431
 End Enum
 
 
@@ -355,6 +389,10 @@ Public Enum SourceIDConstants
 	sicEncounterID = 2
 	mmSrcEncounterID = 2
 	mmSrcVisitID = 2
+	' Person lookup (094): names its screens use.
+	gcAccountMaint = mmSourceAccountID
+	ngSourcePerson = mmSourcePersonID
+	sourceid_chart = mmSourceIDChart
 End Enum
 
 ''' <summary>

@@ -14,4 +14,15 @@ Public Enum LibraryType
     ngLibProviderSpecialty = 9
     ngLibRemitProfile = 10
     ngSIMPricingTemplate = 11
+    ' Another version's names (229 ReportsFilter).
+    AccountLibrary = 9901
+    CDMLibrary = 9902
+    FinancialClassLibrary = 9903
+    LocationLibrary = 9904
+    MedicalRecordLibrary = 9905
+    PayerContractLibrary = 9906
+    ProviderLibrary = 9907
+    SubAccountLibrary = 9908
+    TransportLibrary = 9909
+    payerlibrary = 9910
 End Enum

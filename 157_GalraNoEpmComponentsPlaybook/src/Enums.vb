@@ -18,6 +18,16 @@ Public Enum StatusMsgCalls
     ' Other versions' names (113 BusinessModel): the working status while edits run, and back to ready.
     MMClientStartProgress = mmStatusWorking
     MMClientNormalStatus = mmStatusReady
+    ' Person lookup (094): names its screens use.
+    Clear = mmStatusReady
+    CloseMsg = 9401
+    Hide = 9402
+    Initialize = 9403
+    MMDefault = mmStatusReady
+    mmStatusMsgClear = mmStatusReady
+    ngMMStatusMsgClear = mmStatusReady
+    QBExecuting = 9404
+    SetMsg = 9405
 End Enum
 ''' <summary>
 ''' Message codes that modules send each other, matched by their numeric value. The members are not
@@ -266,4 +276,45 @@ Public Enum QBCalls
     PB_UPDATE_CERT_NBR_GRID = mmWRAuthAuthNbrChange
     msg_NEWREF_Creation = 9601
     msg_FLOW_NEXT = 9602
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    ngQBAddViewPolicy = 9801
+    ngQBAddViewInsurance = 9802
+    ngMMScheduleInsCardUpdate = 9803
+    ' Another version's names (229 ReportsFilter).
+    RedoSavedFilters = 9901
+    ccowmsgFromCKCL = 9902
+    ' Person lookup (094): names its screens use.
+    CLOSEASYNEWSCREEN = 9401
+    eDoChangePractice = 9402
+    eDoClearRoom = 9403
+    eDoLookupPerson = 9404
+    INTGENT_PL_THEN_LOAD = 9405
+    kPCContactAdded = 9406
+    kPCEncounterContactChanged = 9407
+    MM_SHOW_PATIENT = 9408
+    mmQBOpenPatientChart = 9409
+    msgChanAcctActive = 9410
+    msgChanAcctPrevious = 9411
+    msgChanPatActive = 9412
+    msgChanPatPrevious = 9413
+    ngActivateSourceWindow = 9414
+    ngActivateWindow = 9415
+    NGP_FLOOR_STATE_SELECTED = 9416
+    ngSetWindowMode = 9417
+    ngUpdateEmpGuarantors = 9418
+    PostEncounterGuarantor = 9419
+    PostPerson = 9420
+    qbAppMessagePost2Module = 9421
+    REFRESHLSTBOX = 9422
+    SetNextFlow = 9423
+    SetPatientId = 9424
+    WhichButtonPressed = 9425
+End Enum
+
+''' <summary>
+''' The button that closed a screen, as its status (094 frmChartDtl): 3011 saved, 3006 cancelled.
+''' </summary>
+Public Enum ButtonPressed
+    Cancel = 3006
+    Save = 3011
 End Enum

@@ -85,6 +85,8 @@ Public Class MITAREXPopupMenuList
     Private miPopup As Integer
     Public Parent As MITAREXPopupMenuList
 
+    ' The ID the payer lookup (060 Insurance) gives its Select item.
+    Public Const MenuItemSelect As Integer = 9801
     Private Const MF_SEPARATOR As Short = &H800
     Private Const MF_ENABLED As Short = &H0&
     Private Const MF_GRAYED As Short = &H1&

@@ -735,4 +735,11 @@ OutOfHere:
             End If
         End With
     End Sub
+
+    ''' <summary>
+    ''' The given percent of a width (094 frmAMEmployer sizes its list columns with it).
+    ''' </summary>
+    Public Function PercentX(ByVal lWidth As Integer, ByVal dPercent As Double) As Integer
+        Return CInt(lWidth * dPercent / 100)
+    End Function
 End Class

@@ -21,6 +21,16 @@ Public Enum DBMSList
   ' Another version's names (100 EligibilityReferral); PostgreSQL has no counterpart here.
   SQLServer = ngSqlServer
   POSTGRES = 9601
+  ' Another version's names (022 Sql.Ics).
+  eSQLServer = ngSqlServer
+  eMSSQL = ngSqlServer
+  ORACLE_DB = ngOracle
+  ' Another version's name (219 Sql.Scheduling).
+  Oracle10g = ngOracle
+  Access = ngAccess
+    ' Person lookup (094): names its screens use.
+    OLEDB = 9401
+    Sql = ngSqlServer
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.

@@ -12,6 +12,8 @@ Public Enum ParmDirection
     ngParmDirectionOutput = 4
     ' Another version's name (113 BusinessModel).
     Output = ngParmDirectionOutput
+    ' Person lookup (094): names its screens use.
+    ngParmOutput = ngParmDirectionOutput
 End Enum
 Public Enum ParmType
     ''' <summary>
@@ -461,6 +463,75 @@ Public Enum TransTypeFormat
     ' 134 ReportsMisc, no counterpart here: report create/modify/last-run timestamps.
     NGCONVDATETIMEMIL = 9701
     NGDATETIMEMILJULIAN = 9702
+    ' Another version's names (229 ReportsFilter).
+    DC_DATE = mmFormatDate
+    STRING_TYPE = mmFormatText
+    Name = 9901
+    Payer = 9902
+    cdbFmtNumeric = 9903
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    COLUMN_NAME_2CHAR_SN = 9801
+    COLUMN_SSN_F = 9802
+    COLUMN_PHONE_OR_SSN = 9803
+    COLUMN_PHONE_OR_SSN_F = 9804
+    COLUMN_ENCOUNTERS = 9805
+    ngFmtLocalDateAndTime = 9806
+    ngDateTime12Hr = 9807
+    ngLName = 9808
+    ngFName = 9809
+    ngTransColFormatListCode = 9810
+    Insurance_Name = 9811
+    Blank100 = 9812
+    iCapitalized = 9813
+    ' Another version's formats (184 ReportLibrary), no counterpart here.
+    TimeOfDay = 18401
+    eNonResizableDateType = 18402
+    eNonResizableDateToType = 18403
+    ' Person lookup (094): names its screens use.
+    Char_16 = 9401
+    ColumnDataFormat_Z = 9402
+    Date_8 = 9403
+    DateMMDDYYYY = 9404
+    DateTimeStyle109 = 9405
+    dbDateServer = 9406
+    DBQueryToSkip = 9407
+    DBTypePCodeCombo = 9408
+    Demographic = 9409
+    DESC = 9410
+    eBusDate = 9411
+    egdtCodeList = 9412
+    egdtFormatString = 9413
+    eImmutable = 9414
+    EPM_Boolean = 9415
+    eTransUpper = 9416
+    FormatB = 9417
+    FormatB1 = 9418
+    FormatB3 = 9419
+    FormatB4 = 9420
+    FormatB5 = 9421
+    FormatD2 = 9422
+    FormatD4 = 9423
+    FormatD6 = 9424
+    FormatN0 = 9425
+    GUID = 9426
+    IsDate = 9427
+    Lpad = 9428
+    ml_unique = 9429
+    NADefault = 9430
+    ngCodeList = 9431
+    ngCombo = 9432
+    ngExpression = 9433
+    NGMemo = 9434
+    ngNoUpdate = 9435
+    ngTTNone = 9436
+    NGUser = 9437
+    STP_CT_ADDRESS_TYPE = 9438
+    String_63 = 9439
+    tpGetAddressString = 9440
+    tpLiteral = 9441
+    tpLiteralNull = 9442
+    transstr = 9443
+    TypeNAME = 9444
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -532,6 +603,17 @@ Public Enum SignatureFormat
     ' addendum lines) and the allowed-user/group rows it writes as its own SQL.
     NGSIGCONVERT = -9701
     ctTSReportPractice = -9702
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    ngSigUserOnly = -9801
+    ' Person lookup (094): names its screens use.
+    CurrentSign = -9401
+    eNoSignature = mmSigNone
+    ngODBCCrypt = -9402
+    ngSIGTIMESTAMP_TZ = -9403
+    ngTTMinorSignature = -9404
+    ngTTSignature = -9405
+    ngWithFormats = -9406
+    NoSigning = mmSigNone
 End Enum
 
 ''' <summary>

@@ -61,19 +61,19 @@ Partial Friend Class frmReportFilter
 			' Only integer and character columns go into the selected filter list. The
 			' selected-entry block below selects its last item.
 			Case MITAREXReportColumns.DataType.INT_Renamed, MITAREXReportColumns.DataType.CHAR_Renamed
-				cboSelectedFilter(0).Items.Add(macColumns.Item(iFilterIndex).ColumnName)
+				cboSelectedFilter(0).Items.Add(macColumns(iFilterIndex).ColumnName)
 		End Select
 
-		If macColumns.Item(iFilterIndex).SelectedEntry Then
+		If macColumns(iFilterIndex).SelectedEntry Then
 			'data was added from selected entry confirmation form
 			cboSelectedFilter(0).SelectedIndex = cboSelectedFilter(0).Items.Count - 1
 
 			'Set the entry filter components
-			cboNmbrEntries(0).SelectedIndex = macColumns.Item(iFilterIndex).NumberEntries
-			cboEntryFilter(0).SelectedIndex = macColumns.Item(iFilterIndex).EntryFilter
-			Select Case macColumns.Item(iFilterIndex).ColumnDateType
+			cboNmbrEntries(0).SelectedIndex = macColumns(iFilterIndex).NumberEntries
+			cboEntryFilter(0).SelectedIndex = macColumns(iFilterIndex).EntryFilter
+			Select Case macColumns(iFilterIndex).ColumnDateType
 				Case MITAREXReportColumns.DateType.FISCAL, MITAREXReportColumns.DateType.GREGORIAN
-					sCurrentFilter = macColumns.Item(iFilterIndex).EntryFilterData
+					sCurrentFilter = macColumns(iFilterIndex).EntryFilterData
 					'parse the dates
 					mobjUtility.ParseDate(sCurrentFilter, sFromDate, sToDate)
 					'set the text boxes
@@ -83,19 +83,19 @@ Partial Friend Class frmReportFilter
 					'set the TO date to todays date
 					lblEntryFromTo(1).Text = Date.Today.ToString("MM/dd/yyyy")
 					'calculate the FROM date using the relative date
-					lblEntryFromTo(0).Text = mobjUtility.ConvertDate(CShort(macColumns.Item(iFilterIndex).YearAgo), CShort(macColumns.Item(iFilterIndex).MonthAgo), CShort(macColumns.Item(iFilterIndex).DayAgo))
+					lblEntryFromTo(0).Text = mobjUtility.ConvertDate(CShort(macColumns(iFilterIndex).YearAgo), CShort(macColumns(iFilterIndex).MonthAgo), CShort(macColumns(iFilterIndex).DayAgo))
 			End Select
 
 			'If a month value was entered then set the month label.
-			If macColumns.Item(iFilterIndex).MonthEntries > 0 Then
+			If macColumns(iFilterIndex).MonthEntries > 0 Then
 				' The month text is appended to the label, not replacing it.
-				lblT(8).Text = lblT(8).Text & "Month : " & macColumns.Item(iFilterIndex).MonthEntries
+				lblT(8).Text = lblT(8).Text & "Month : " & macColumns(iFilterIndex).MonthEntries
 			End If
 		End If
 
 		' An ANDOR of 2 means NOT, which matches the combiner lists at the end of this method.
 		' The negative time period is restored only in that case.
-		If macColumns.Item(iFilterIndex).ANDOR = 2 Then
+		If macColumns(iFilterIndex).ANDOR = 2 Then
 			' Clear the values left over from the selected-entry block, so an empty
 			' NegativeFilterData can't show the entry filter's dates.
 			sCurrentFilter = ""
@@ -103,10 +103,10 @@ Partial Friend Class frmReportFilter
 			sToDate = ""
 
 			' NegativeFilter is used directly as the list position.
-			cboFilterNegativeTimePeriod.SelectedIndex = macColumns.Item(iFilterIndex).NegativeFilter
-			Select Case macColumns.Item(iFilterIndex).ColumnDateType
+			cboFilterNegativeTimePeriod.SelectedIndex = macColumns(iFilterIndex).NegativeFilter
+			Select Case macColumns(iFilterIndex).ColumnDateType
 				Case MITAREXReportColumns.DateType.FISCAL, MITAREXReportColumns.DateType.GREGORIAN
-					sCurrentFilter = macColumns.Item(iFilterIndex).NegativeFilterData
+					sCurrentFilter = macColumns(iFilterIndex).NegativeFilterData
 					'parse the dates
 					mobjUtility.ParseDate(sCurrentFilter, sFromDate, sToDate)
 					'set the text boxes
@@ -120,12 +120,12 @@ Partial Friend Class frmReportFilter
 					'set the TO date to todays date
 					lblFilterNoValueTo.Text = Date.Today.ToString("MM/dd/yyyy")
 					'calculate the FROM date using the relative date
-					lblFilterNoValueFrom.Text = mobjUtility.ConvertDate(CShort(macColumns.Item(iFilterIndex).YearAgo), CShort(macColumns.Item(iFilterIndex).MonthAgo), CShort(macColumns.Item(iFilterIndex).DayAgo))
+					lblFilterNoValueFrom.Text = mobjUtility.ConvertDate(CShort(macColumns(iFilterIndex).YearAgo), CShort(macColumns(iFilterIndex).MonthAgo), CShort(macColumns(iFilterIndex).DayAgo))
 					' For relative dates only the year, month and day offsets are kept, so the
 					' FROM date can be recalculated later.
-					miFilterNegativeYear = CShort(macColumns.Item(iFilterIndex).YearAgo)
-					miFilterNegativeMonth = CShort(macColumns.Item(iFilterIndex).MonthAgo)
-					miFilterNegativeDay = CShort(macColumns.Item(iFilterIndex).DayAgo)
+					miFilterNegativeYear = CShort(macColumns(iFilterIndex).YearAgo)
+					miFilterNegativeMonth = CShort(macColumns(iFilterIndex).MonthAgo)
+					miFilterNegativeDay = CShort(macColumns(iFilterIndex).DayAgo)
 			End Select
 		End If
 
@@ -164,72 +164,72 @@ Partial Friend Class frmReportFilter
 			' operators.
 			.Clear()
 			.Visible = True
-			Select Case macColumns.Item(iFilterIndex).FilterType
+			Select Case macColumns(iFilterIndex).FilterType
 				Case MITAREXReportColumns.FilterTypes.ALPHANUMERIC
 					' Entry 0 carries the value 0, and a FilterExp of 0 means "no filter"
 					' throughout this method.
 					.ListItems.Add(0, Nothing, "<none>", Nothing, Nothing, 0, False, True, CType(0, ReportFilter), Nothing)
-					.ListItems.Add(1, Nothing, "Equal", Nothing, Nothing, 0, False, True, ReportFilter.Equals, Nothing)
-					.ListItems.Add(2, Nothing, "Not Equal", Nothing, Nothing, 0, False, True, ReportFilter.NotEqual, Nothing)
-					.ListItems.Add(3, Nothing, "Like", Nothing, Nothing, 0, False, True, ReportFilter.SQLLike, Nothing)
-					.ListItems.Add(4, Nothing, "Contains", Nothing, Nothing, 0, False, True, ReportFilter.Contains, Nothing)
-					.ListItems.Add(5, Nothing, "IN", Nothing, Nothing, 0, False, True, ReportFilter.IN_Renamed, Nothing)
-					.ListItems.Add(6, Nothing, "Not IN", Nothing, Nothing, 0, False, True, ReportFilter.NotIN, Nothing)
+					.ListItems.Add(1, Nothing, "Equal", Nothing, Nothing, 0, False, True, ReportFilter.mmReportEqual, Nothing)
+					.ListItems.Add(2, Nothing, "Not Equal", Nothing, Nothing, 0, False, True, ReportFilter.mmReportNotEqual, Nothing)
+					.ListItems.Add(3, Nothing, "Like", Nothing, Nothing, 0, False, True, ReportFilter.mmReportLike, Nothing)
+					.ListItems.Add(4, Nothing, "Contains", Nothing, Nothing, 0, False, True, ReportFilter.mmReportContains, Nothing)
+					.ListItems.Add(5, Nothing, "IN", Nothing, Nothing, 0, False, True, ReportFilter.mmReportIN, Nothing)
+					.ListItems.Add(6, Nothing, "Not IN", Nothing, Nothing, 0, False, True, ReportFilter.mmReportNotIN, Nothing)
 				Case MITAREXReportColumns.FilterTypes.NUMERIC, MITAREXReportColumns.FilterTypes.CURRENCY
 					Dim bAllowIN As Byte = 8 'default value
 					.ListItems.Add(0, Nothing, "<none>", Nothing, Nothing, 0, False, True, CType(0, ReportFilter), Nothing)
-					.ListItems.Add(1, Nothing, "Equal", Nothing, Nothing, 0, False, True, ReportFilter.Equals, Nothing)
-					.ListItems.Add(2, Nothing, "Not Equal", Nothing, Nothing, 0, False, True, ReportFilter.NotEqual, Nothing)
-					.ListItems.Add(3, Nothing, "Greater Than", Nothing, Nothing, 0, False, True, ReportFilter.GreaterThan, Nothing)
-					.ListItems.Add(4, Nothing, "Less Than", Nothing, Nothing, 0, False, True, ReportFilter.LessThan, Nothing)
-					.ListItems.Add(5, Nothing, "Greater Or Equal", Nothing, Nothing, 0, False, True, ReportFilter.GreaterEqual, Nothing)
-					.ListItems.Add(6, Nothing, "Less Or Equal", Nothing, Nothing, 0, False, True, ReportFilter.LessEqual, Nothing)
-					.ListItems.Add(7, Nothing, "IN", Nothing, Nothing, 0, False, True, ReportFilter.IN_Renamed, Nothing)
-					.ListItems.Add(8, Nothing, "Not IN", Nothing, Nothing, 0, False, True, ReportFilter.NotIN, Nothing)
+					.ListItems.Add(1, Nothing, "Equal", Nothing, Nothing, 0, False, True, ReportFilter.mmReportEqual, Nothing)
+					.ListItems.Add(2, Nothing, "Not Equal", Nothing, Nothing, 0, False, True, ReportFilter.mmReportNotEqual, Nothing)
+					.ListItems.Add(3, Nothing, "Greater Than", Nothing, Nothing, 0, False, True, ReportFilter.mmReportGreater, Nothing)
+					.ListItems.Add(4, Nothing, "Less Than", Nothing, Nothing, 0, False, True, ReportFilter.mmReportLess, Nothing)
+					.ListItems.Add(5, Nothing, "Greater Or Equal", Nothing, Nothing, 0, False, True, ReportFilter.mmReportGreaterAndEqual, Nothing)
+					.ListItems.Add(6, Nothing, "Less Or Equal", Nothing, Nothing, 0, False, True, ReportFilter.mmReportLessAndEqual, Nothing)
+					.ListItems.Add(7, Nothing, "IN", Nothing, Nothing, 0, False, True, ReportFilter.mmReportIN, Nothing)
+					.ListItems.Add(8, Nothing, "Not IN", Nothing, Nothing, 0, False, True, ReportFilter.mmReportNotIN, Nothing)
 				Case MITAREXReportColumns.FilterTypes.TIMESTAMP, MITAREXReportColumns.FilterTypes.DATE_Renamed
 					.ListItems.Add(0, Nothing, "<none>", Nothing, Nothing, 0, False, True, CType(0, ReportFilter), Nothing)
-					.ListItems.Add(1, Nothing, "On", Nothing, Nothing, 0, False, True, ReportFilter.Equals, Nothing)
-					.ListItems.Add(2, Nothing, "Not On", Nothing, Nothing, 0, False, True, ReportFilter.NotEqual, Nothing)
-					.ListItems.Add(3, Nothing, "Before", Nothing, Nothing, 0, False, True, ReportFilter.LessThan, Nothing)
-					.ListItems.Add(4, Nothing, "After", Nothing, Nothing, 0, False, True, ReportFilter.GreaterThan, Nothing)
-					.ListItems.Add(5, Nothing, "On or Before", Nothing, Nothing, 0, False, True, ReportFilter.LessEqual, Nothing)
-					.ListItems.Add(6, Nothing, "On or After", Nothing, Nothing, 0, False, True, ReportFilter.GreaterEqual, Nothing)
-					.ListItems.Add(7, Nothing, "Between", Nothing, Nothing, 0, False, True, Nothing, ReportFilter.Between)
+					.ListItems.Add(1, Nothing, "On", Nothing, Nothing, 0, False, True, ReportFilter.mmReportEqual, Nothing)
+					.ListItems.Add(2, Nothing, "Not On", Nothing, Nothing, 0, False, True, ReportFilter.mmReportNotEqual, Nothing)
+					.ListItems.Add(3, Nothing, "Before", Nothing, Nothing, 0, False, True, ReportFilter.mmReportLess, Nothing)
+					.ListItems.Add(4, Nothing, "After", Nothing, Nothing, 0, False, True, ReportFilter.mmReportGreater, Nothing)
+					.ListItems.Add(5, Nothing, "On or Before", Nothing, Nothing, 0, False, True, ReportFilter.mmReportLessAndEqual, Nothing)
+					.ListItems.Add(6, Nothing, "On or After", Nothing, Nothing, 0, False, True, ReportFilter.mmReportGreaterAndEqual, Nothing)
+					.ListItems.Add(7, Nothing, "Between", Nothing, Nothing, 0, False, True, Nothing, ReportFilter.mmReportBetween)
 				Case Else
 					.ListItems.Add(0, Nothing, "<none>", Nothing, Nothing, 0, False, True, CType(0, ReportFilter), Nothing)
-					.ListItems.Add(1, Nothing, "Equal", Nothing, Nothing, 0, False, True, ReportFilter.Equals, Nothing)
-					.ListItems.Add(2, Nothing, "Not Equal", Nothing, Nothing, 0, False, True, ReportFilter.NotEqual, Nothing)
-					.ListItems.Add(3, Nothing, "Greater than", Nothing, Nothing, 0, False, True, ReportFilter.GreaterThan, Nothing)
-					.ListItems.Add(4, Nothing, "Less than", Nothing, Nothing, 0, False, True, ReportFilter.LessThan, Nothing)
+					.ListItems.Add(1, Nothing, "Equal", Nothing, Nothing, 0, False, True, ReportFilter.mmReportEqual, Nothing)
+					.ListItems.Add(2, Nothing, "Not Equal", Nothing, Nothing, 0, False, True, ReportFilter.mmReportNotEqual, Nothing)
+					.ListItems.Add(3, Nothing, "Greater than", Nothing, Nothing, 0, False, True, ReportFilter.mmReportGreater, Nothing)
+					.ListItems.Add(4, Nothing, "Less than", Nothing, Nothing, 0, False, True, ReportFilter.mmReportLess, Nothing)
 			End Select
 
 			.ListIndex = 0
 			'Select the correct current filter expression to show in the combobox
-			'that matches the filter 'macColumns.Item(iFilterIndex).FilterType'
-			If macColumns.Item(iFilterIndex).FilterExp <= 7 Then
+			'that matches the filter 'macColumns(iFilterIndex).FilterType'
+			If macColumns(iFilterIndex).FilterExp <= 7 Then
 				'If the filter exp is <= 7 then the filter index is the same as the combo box index
-				Call gobjMisc.ComboFindString(cboCustomFilterExp(iNumFields - 1), CStr(macColumns.Item(iFilterIndex).FilterExp), 1)
+				Call gobjMisc.ComboFindString(cboCustomFilterExp(iNumFields - 1), CStr(macColumns(iFilterIndex).FilterExp), 1)
 			Else
 				' Saved expressions above 7 are not list positions. For text columns the
 				' offset is 10 - (ListCount - 1). The text list has 7 entries, so the offset
 				' is 10 - 6 = 4. A saved 9 gives index 5 ("IN") and a saved 10 gives index 6
 				' ("Not IN").
-				If macColumns.Item(iFilterIndex).FilterType = MITAREXReportColumns.FilterTypes.ALPHANUMERIC And macColumns.Item(iFilterIndex).FilterExp <> 11 Then
+				If macColumns(iFilterIndex).FilterType = MITAREXReportColumns.FilterTypes.ALPHANUMERIC And macColumns(iFilterIndex).FilterExp <> 11 Then
 					'for string values use the correct index offset which is calculated by using
 					'10 (The Filter Value of where the switch happens, character filters start at 10)
 					'minus the diference between the last filter types list count.
-					cboCustomFilterExp(iNumFields - 1).ListIndex = macColumns.Item(iFilterIndex).FilterExp - (10 - (cboCustomFilterExp(iNumFields - 1).ListCount - 1))
+					cboCustomFilterExp(iNumFields - 1).ListIndex = macColumns(iFilterIndex).FilterExp - (10 - (cboCustomFilterExp(iNumFields - 1).ListCount - 1))
 				Else
 					' For the other lists a saved value above 7 sits one place lower. In the
 					' numeric list 8 gives index 7 ("IN") and 9 gives index 8 ("Not IN"). In
 					' the date list 8 gives index 7 ("Between").
-					If macColumns.Item(iFilterIndex).FilterExp <> 11 Then
+					If macColumns(iFilterIndex).FilterExp <> 11 Then
 						'here we can use the regular offset we calculated in the initial lines just subtract the current value (from where the switch happens) which is included in the FilterExp be 1.
-						cboCustomFilterExp(iNumFields - 1).ListIndex = macColumns.Item(iFilterIndex).FilterExp - 1
+						cboCustomFilterExp(iNumFields - 1).ListIndex = macColumns(iFilterIndex).FilterExp - 1
 					Else
 						' A saved 11 always selects list position 4, whatever the filter type.
 						' In the text list that position is "Contains".
-						If macColumns.Item(iFilterIndex).FilterExp = 11 Then
+						If macColumns(iFilterIndex).FilterExp = 11 Then
 							'special business for Like filters saved in report query tables
 							cboCustomFilterExp(iNumFields - 1).ListIndex = 4
 						End If
@@ -272,7 +272,7 @@ Partial Friend Class frmReportFilter
 				masCustomFilter(1, iNumFields - 1) = CStr(iTypeIndex)
 				masCustomFilter(2, iNumFields - 1) = "DATE"
 				With txtCustomDate.Item(iTypeIndex)
-					If macColumns.Item(iFilterIndex).FilterExp = 0 Then
+					If macColumns(iFilterIndex).FilterExp = 0 Then
 						' With no operator, row 0 formats its single date box with True and
 						' every later row uses False.
 						If iTypeIndex = 0 Then
@@ -299,17 +299,17 @@ Partial Friend Class frmReportFilter
 						MMFormatTextBox(txtCustomDateTo.Item(iTypeIndex), False)
 						' Single-date operators are below 8. Values of 8 and up, such as
 						' Between, show the From/To pair and hide the single date box.
-						If macColumns.Item(iFilterIndex).FilterExp < 8 Then
+						If macColumns(iFilterIndex).FilterExp < 8 Then
 							.Visible = True
 							txtCustomDateFrom.Item(iTypeIndex).Visible = False
 							txtCustomDateTo.Item(iTypeIndex).Visible = False
 							' FilterData is stored in database form and is reformatted here
 							' for display.
-							.CtlText = gobjODBC.DBFormat(macColumns.Item(iFilterIndex).FilterData, TransTypeFormat.Date_Renamed, True)
+							.CtlText = gobjODBC.DBFormat(macColumns(iFilterIndex).FilterData, TransTypeFormat.mmFormatDate, True)
 						Else
-							Select Case macColumns.Item(iFilterIndex).ColumnDateType
+							Select Case macColumns(iFilterIndex).ColumnDateType
 								Case MITAREXReportColumns.DateType.FISCAL, MITAREXReportColumns.DateType.GREGORIAN
-									sCurrentFilter = macColumns.Item(iFilterIndex).FilterData
+									sCurrentFilter = macColumns(iFilterIndex).FilterData
 									'parse the dates
 									mobjUtility.ParseDate(sCurrentFilter, sFromDate, sToDate)
 									'set the text boxes
@@ -329,7 +329,7 @@ Partial Friend Class frmReportFilter
 									'set the TO date to todays date
 									txtCustomDateTo.Item(iTypeIndex).Text = Date.Today.ToString("MM/dd/yyyy")
 									'calculate the FROM date using the relative date
-									txtCustomDateFrom.Item(iTypeIndex).Text = mobjUtility.ConvertDate(CShort(macColumns.Item(iFilterIndex).YearAgo), CShort(macColumns.Item(iFilterIndex).MonthAgo), CShort(macColumns.Item(iFilterIndex).DayAgo))
+									txtCustomDateFrom.Item(iTypeIndex).Text = mobjUtility.ConvertDate(CShort(macColumns(iFilterIndex).YearAgo), CShort(macColumns(iFilterIndex).MonthAgo), CShort(macColumns(iFilterIndex).DayAgo))
 							End Select
 							.Visible = False
 						End If
@@ -357,17 +357,17 @@ Partial Friend Class frmReportFilter
 				masCustomFilter(1, iNumFields - 1) = CStr(iTypeIndex)
 				masCustomFilter(2, iNumFields - 1) = "NUMERIC"
 				With txtCustomInt.Item(iTypeIndex)
-					If macColumns.Item(iFilterIndex).FilterExp = 0 Then
+					If macColumns(iFilterIndex).FilterExp = 0 Then
 						.Text = String.Empty
 						MMFormatTextBox(txtCustomInt.Item(iTypeIndex), False)
 						cmdAddSqlInItemN(iTypeIndex).Enabled = False
 					Else
 						MMFormatTextBox(txtCustomInt.Item(iTypeIndex), True)
-						.Text = macColumns.Item(iFilterIndex).FilterData
+						.Text = macColumns(iFilterIndex).FilterData
 						' The literal 8 is the saved value that lands on "IN" in the numeric
 						' list through the FilterExp - 1 mapping, so it also enables the
 						' add-item button.
-						If macColumns.Item(iFilterIndex).FilterExp = ReportFilter.IN_Renamed Or macColumns.Item(iFilterIndex).FilterExp = ReportFilter.NotIN Or macColumns.Item(iFilterIndex).FilterExp = 8 Then
+						If macColumns(iFilterIndex).FilterExp = ReportFilter.mmReportIN Or macColumns(iFilterIndex).FilterExp = ReportFilter.mmReportNotIN Or macColumns(iFilterIndex).FilterExp = 8 Then
 							cmdAddSqlInItemN(iTypeIndex).Enabled = True
 						Else
 							cmdAddSqlInItemN(iTypeIndex).Enabled = False
@@ -389,7 +389,7 @@ Partial Friend Class frmReportFilter
 				masCustomFilter(1, iNumFields - 1) = CStr(iTypeIndex)
 				masCustomFilter(2, iNumFields - 1) = "CHAR"
 				With txtCustomChar.Item(iTypeIndex)
-					If macColumns.Item(iFilterIndex).FilterExp = 0 Then
+					If macColumns(iFilterIndex).FilterExp = 0 Then
 						.Text = String.Empty
 						MMFormatTextBox(txtCustomChar.Item(iTypeIndex), False)
 						cmdAddSqlInItem(iTypeIndex).Enabled = False
@@ -398,15 +398,15 @@ Partial Friend Class frmReportFilter
 						' Tag keeps the full list for every non-empty text filter, with the
 						' delimiter normalized. For IN lists the text box only shows what
 						' ParseIN returns from that list.
-						.Tag = mobjUtility.ChangeDelimeterInOldInClauseString(macColumns.Item(iFilterIndex).FilterData)
-						If macColumns.Item(iFilterIndex).FilterExp = ReportFilter.IN_Renamed Or macColumns.Item(iFilterIndex).FilterExp = ReportFilter.NotIN Then
-							txtCustomChar.Item(iTypeIndex).Text = mobjUtility.ParseIN(mobjUtility.ChangeDelimeterInOldInClauseString(macColumns.Item(iFilterIndex).FilterData), 6)
+						.Tag = mobjUtility.ChangeDelimeterInOldInClauseString(macColumns(iFilterIndex).FilterData)
+						If macColumns(iFilterIndex).FilterExp = ReportFilter.mmReportIN Or macColumns(iFilterIndex).FilterExp = ReportFilter.mmReportNotIN Then
+							txtCustomChar.Item(iTypeIndex).Text = mobjUtility.ParseIN(mobjUtility.ChangeDelimeterInOldInClauseString(macColumns(iFilterIndex).FilterData), 6)
 							cmdAddSqlInItem(iTypeIndex).Enabled = True
 							' The text box is disabled for IN lists, so the list changes only
 							' through the add-item button.
 							txtCustomChar.Item(iTypeIndex).Enabled = False
 						Else
-							.Text = macColumns.Item(iFilterIndex).FilterData
+							.Text = macColumns(iFilterIndex).FilterData
 							cmdAddSqlInItem(iTypeIndex).Enabled = False
 							txtCustomChar.Item(iTypeIndex).Enabled = True
 						End If
@@ -422,12 +422,12 @@ Partial Friend Class frmReportFilter
 				masCustomFilter(1, iNumFields - 1) = CStr(iTypeIndex)
 				masCustomFilter(2, iNumFields - 1) = "MONEY"
 				With txtCustomMoney.Item(iTypeIndex)
-					If macColumns.Item(iFilterIndex).FilterExp = 0 Then
+					If macColumns(iFilterIndex).FilterExp = 0 Then
 						MMFormatTextBox(txtCustomMoney.Item(iTypeIndex), False)
 						.Text = String.Empty
 					Else
 						MMFormatTextBox(txtCustomMoney.Item(iTypeIndex), True)
-						.Text = macColumns.Item(iFilterIndex).FilterData
+						.Text = macColumns(iFilterIndex).FilterData
 					End If
 				End With
 			Case MITAREXReportColumns.DataType.DECIMAL_Renamed
@@ -445,14 +445,14 @@ Partial Friend Class frmReportFilter
 				masCustomFilter(1, iNumFields - 1) = CStr(iTypeIndex)
 				masCustomFilter(2, iNumFields - 1) = "DECIMAL"
 				With txtCustomDecimal.Item(iTypeIndex)
-					If macColumns.Item(iFilterIndex).FilterExp = 0 Then
+					If macColumns(iFilterIndex).FilterExp = 0 Then
 						MMFormatTextBox(txtCustomDecimal.Item(iTypeIndex), False)
 						.Text = String.Empty
 						cmdAddSqlInItemD(iTypeIndex).Enabled = False
 					Else
 						MMFormatTextBox(txtCustomDecimal.Item(iTypeIndex), True)
-						.Text = macColumns.Item(iFilterIndex).FilterData
-						If macColumns.Item(iFilterIndex).FilterExp = ReportFilter.IN_Renamed Or macColumns.Item(iFilterIndex).FilterExp = ReportFilter.NotIN Or macColumns.Item(iFilterIndex).FilterExp = 8 Then
+						.Text = macColumns(iFilterIndex).FilterData
+						If macColumns(iFilterIndex).FilterExp = ReportFilter.mmReportIN Or macColumns(iFilterIndex).FilterExp = ReportFilter.mmReportNotIN Or macColumns(iFilterIndex).FilterExp = 8 Then
 							cmdAddSqlInItemD(iTypeIndex).Enabled = True
 						Else
 							cmdAddSqlInItemD(iTypeIndex).Enabled = False
@@ -469,12 +469,12 @@ Partial Friend Class frmReportFilter
 				masCustomFilter(1, iNumFields - 1) = CStr(iTypeIndex)
 				masCustomFilter(2, iNumFields - 1) = "BOOL"
 				With txtCustomBool.Item(iTypeIndex)
-					If macColumns.Item(iFilterIndex).FilterExp = 0 Then
+					If macColumns(iFilterIndex).FilterExp = 0 Then
 						MMFormatTextBox(txtCustomBool.Item(iTypeIndex), False)
 						.Text = String.Empty
 					Else
 						MMFormatTextBox(txtCustomBool.Item(iTypeIndex), True)
-						.Text = macColumns.Item(iFilterIndex).FilterData
+						.Text = macColumns(iFilterIndex).FilterData
 					End If
 				End With
 			Case Else
@@ -484,11 +484,11 @@ Partial Friend Class frmReportFilter
 		End Select
 
 		'Copy the Column Name into the Label and the tooltip so the user can see the full title.
-		ToolTip1.SetToolTip(lblCustomField(iNumFields - 1), macColumns.Item(iFilterIndex).ColumnName.ToString())
+		ToolTip1.SetToolTip(lblCustomField(iNumFields - 1), macColumns(iFilterIndex).ColumnName.ToString())
 		' AutoEllipsis cuts long names short, and the tooltip shows the full name.
 		With lblCustomField(iNumFields - 1)
 			.Visible = True
-			.Text = macColumns.Item(iFilterIndex).ColumnName.ToString()
+			.Text = macColumns(iFilterIndex).ColumnName.ToString()
 			.AutoEllipsis = True
 		End With
 
@@ -500,7 +500,7 @@ Partial Friend Class frmReportFilter
 			If iNumFields = 1 Then
 				.Items.Insert(0, " ")
 				.Items.Insert(1, "NOT")
-				Select Case macColumns.Item(iFilterIndex).ANDOR
+				Select Case macColumns(iFilterIndex).ANDOR
 					Case 2
 						.SelectedIndex = 1
 					Case 3
@@ -515,10 +515,10 @@ Partial Friend Class frmReportFilter
 				.Items.Insert(0, "AND")
 				.Items.Insert(1, "OR")
 				.Items.Insert(2, "NOT")
-				If macColumns.Item(iFilterIndex).ANDOR = 3 Then
+				If macColumns(iFilterIndex).ANDOR = 3 Then
 					.SelectedIndex = 0
 				Else
-					.SelectedIndex = macColumns.Item(iFilterIndex).ANDOR
+					.SelectedIndex = macColumns(iFilterIndex).ANDOR
 				End If
 			End If
 		End With

@@ -808,46 +808,46 @@ ErrHandler:
             Select Case UDName
 
                 Case "ud_demo1"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD1PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo1Caption, False)
 
                 Case "ud_demo2"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD2PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo2Caption, False)
 
                 Case "ud_demo3"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD3PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo3Caption, False)
 
                 Case "ud_demo4"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD4PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo4Caption, False)
 
                 Case "ud_demo5"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD5PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo5Caption, False)
 
                 Case "ud_demo6"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD6PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo6Caption, False)
 
                 Case "ud_demo7"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD7PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo7Caption, False)
 
                 Case "ud_demo8"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD8PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo8Caption, False)
 
                 Case "ud_demo9"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD9PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo9Caption, False)
 
                 Case "ud_demo10"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD10PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo10Caption, False)
 
                 Case "ud_demo11"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD11PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo11Caption, False)
 
                 Case "ud_demo12"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD12PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo12Caption, False)
 
                 Case "ud_demo13"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD13PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo13Caption, False)
 
                 Case "ud_demo14"
-                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD14PracticeName, False)
+                    strConverted = gobjODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemo14Caption, False)
 
             End Select
 
@@ -1092,5 +1092,34 @@ ErrHandler:
             Return strValue
 
         End If
+    End Function
+
+    ''' <summary>
+    ''' The GROUP BY that closes the Laboratory tab's insert (modPatient's lab SQL): every column
+    ''' LabSQL selects for the tab's report kind, so an order comes once however many result rows
+    ''' it joins that the report does not show. Result columns are selected for kind 1 only.
+    ''' </summary>
+    Public Function GetLabGroupByQuery(ByVal LabIDTmpTbl As String, ByVal TabReportID As Integer) As String
+        Dim sGroupBy As String = " GROUP BY ln.person_id, ln.enterprise_id, ln.practice_id, ln.enc_id "
+        With gcReport.Tabs("Laboratory")
+            If TabReportID = 0 Or TabReportID = 1 Or TabReportID = 2 Or TabReportID = 3 Then
+                If .Columns("test_desc").SelectedReportColumn Then sGroupBy = sGroupBy & ",ln.test_desc "
+                If .Columns("coll_date_time").SelectedReportColumn Then sGroupBy = sGroupBy & ",ln.create_timestamp "
+                If .Columns("ngn_status").SelectedReportColumn Then sGroupBy = sGroupBy & ",ln.ngn_status "
+                If .Columns("test_status").SelectedReportColumn Then sGroupBy = sGroupBy & ",ln.test_status "
+            End If
+            If TabReportID = 1 Then
+                If .Columns("result_desc").SelectedReportColumn Then sGroupBy = sGroupBy & ",lrox.result_desc "
+                If .Columns("observ_value").SelectedReportColumn Then sGroupBy = sGroupBy & ",lrox.observ_value "
+                If .Columns("units").SelectedReportColumn Then sGroupBy = sGroupBy & ",lrox.units "
+                If .Columns("ref_range").SelectedReportColumn Then sGroupBy = sGroupBy & ",lrox.ref_range "
+                If .Columns("abnorm_flags").SelectedReportColumn Then sGroupBy = sGroupBy & ",lrox.abnorm_flags "
+                If .Columns("obs_date_time").SelectedReportColumn Then sGroupBy = sGroupBy & ",lrox.obs_date_time "
+            End If
+            If .Columns("provider_description").SelectedReportColumn Then sGroupBy = sGroupBy & ",provider_mstr.description "
+            If .Columns("external_system_name").SelectedReportColumn Then sGroupBy = sGroupBy & ",external_system.external_system_name "
+            If .Columns("ordered_elsewhere_ind").SelectedReportColumn Then sGroupBy = sGroupBy & ",ln.ordered_elsewhere_ind "
+        End With
+        GetLabGroupByQuery = sGroupBy
     End Function
 End Class

@@ -31,6 +31,28 @@ Public Class ZALRONIXColumn
         Between_Filter = 7
         GreaterThanEqual_Filter = 8
         Contains_Filter = 11
+        ' Other files' names for the same filters; IN and NOT IN take the two free codes before
+        ' Contains, as in 134 ReportFilter (9, 10, 11).
+        Greater_Filter = GreaterThan_Filter
+        Less_Filter = LessThan_Filter
+        More_Equal_Filter = GreaterThanEqual_Filter
+        Less_Equal_Filter = LessThanEqual_Filter
+        IN_Filter = 9
+        NOT_IN_Filter = 10
+        ' ZALRONIXReport.ColumnFilterExp words Is and Is Not as = and <>.
+        Is_Filter = Equals_Filter
+        Is_Not_Filter = NotEquals_Filter
+        ' Filters on a picked value, user, provider, practice, enterprise or entity.
+        Value_Filter = 14
+        User_Filter = 15
+        Provider_Filter = 16
+        Practice_Filter = 17
+        EnterPrise_Filter = 18
+        Entity_filter = 19
+    End Enum
+    ' A report column's FilterExp: 0 means no filter (134 ReportFilter.mmReportNoFilter).
+    Public Enum Expression
+        None_Expression = 0
     End Enum
     Public Enum FieldFilterDate
         None_Filter_Date = 0

@@ -2737,7 +2737,7 @@ Error_Renamed:
     ''' </summary>
     Private Function ColumnFilterExpByWords(ByVal i As Integer, ByRef FilterType As GalraNo.Epm.Components.Reports.Misc.ReportFilterType) As String
         Dim strResult As String = ""
-        If FilterType = Epm.Components.Reports.Misc.ReportFilterType.Text Then
+        If FilterType = Epm.Components.Reports.Misc.ReportFilterType.mmReportCharType Then
             Select Case i
                 Case 0 ' None
                     strResult = Nothing
@@ -2754,7 +2754,7 @@ Error_Renamed:
                 Case 6 ' Not In
                     strResult = "NOT IN"
             End Select
-        ElseIf FilterType = Epm.Components.Reports.Misc.ReportFilterType.Age Or FilterType = Epm.Components.Reports.Misc.ReportFilterType.Numeric Then
+        ElseIf FilterType = Epm.Components.Reports.Misc.ReportFilterType.Age Or FilterType = Epm.Components.Reports.Misc.ReportFilterType.mmReportNumericType Then
             Select Case i
                 Case 0 ' None
                     strResult = Nothing
@@ -2776,7 +2776,7 @@ Error_Renamed:
                     strResult = "NOT IN"
             End Select
 
-        ElseIf FilterType = Epm.Components.Reports.Misc.ReportFilterType.Dollar Or FilterType = Epm.Components.Reports.Misc.ReportFilterType.Date Then
+        ElseIf FilterType = Epm.Components.Reports.Misc.ReportFilterType.mmReportMoneyType Or FilterType = Epm.Components.Reports.Misc.ReportFilterType.mmReportDateType Then
             Select Case i
                 Case 0 ' None
                     strResult = Nothing

@@ -378,7 +378,7 @@ ExitHere:
             Using oReader As New SmartDataReader(SQL_Query, gcTopReport.ReportDB.DBClient)
                 Do While oReader.Read
 
-                    sCurResult = Trim(CType(oReader(FieldName), String))
+                    sCurResult = Trim(oReader(FieldName).ToString())
 
                     ' Blank values are skipped and not counted, so a separator only ever falls
                     ' between two non-blank values.

@@ -12,6 +12,42 @@ Imports System.Runtime.InteropServices
         Immunization = 2
     End Enum
 
+    ''' <summary>
+    ''' Active: the legend codes ZALRONIXReport.Status gives (0 All, 1 Active, 2 Inactive, 3 Pending).
+    ''' </summary>
+    Public Enum ActiveStates
+        All = 0
+        Active = 1
+        Inactive = 2
+        Pending = 3
+    End Enum
+
+    ''' <summary>
+    ''' NGApplicationTab: the code table frmReportFilter gives (all 0, next 1, other 2, neato 3, exclude 4).
+    ''' </summary>
+    ' NGApplicationTab keeps these codes in glNGApplication, which the patient SQL reads as
+    ' NGAppTypes.
+    Public Enum ApplicationTab
+        all_type = 0
+        next_type = 1
+        other_type = 2
+        neato_type = 3
+        exclude_type = 4
+    End Enum
+
+    ''' <summary>
+    ''' NumberOfTimesFilterIndex: the operators NumberOfTimesFilter gives (0 none, 1 to 6).
+    ''' </summary>
+    Public Enum FilterNumberIndex
+        None = 0
+        EqualTo = 1
+        NotEqualTo = 2
+        GreaterThan = 3
+        LessThan = 4
+        GreaterOrEqual = 5
+        LessOrEqual = 6
+    End Enum
+
     Private msTabName As String
 
     Private msCode As String
@@ -642,7 +678,7 @@ Imports System.Runtime.InteropServices
     ''' Builds a date from YearAgo, MonthAgo and DayAgo through Utility. When the flag is True, the
     ''' result is also passed through ConvertDateToString.
     ''' </summary>
-    Public Function DateVariable(ByRef blnConvertDateToString As Boolean) As String
+    Public Function DateVariable(Optional ByRef blnConvertDateToString As Boolean = False) As String
 
         If blnConvertDateToString Then
             DateVariable = mobjUtility.ConvertDateToString(mobjUtility.ConvertDate(miYearAgo, miMonthAgo, miDayAgo))

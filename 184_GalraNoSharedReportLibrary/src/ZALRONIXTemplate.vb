@@ -94,8 +94,8 @@ Public Class ZALRONIXColumns
     ''' </remarks>
     Public Function Add(ByVal TableName As String, ByVal ColumnName As String, _
                    ByVal ColumnDataType As ZALRONIXColumn.FieldType, ByVal ItemIndex As Short, _
-                   ByVal CheckedTemplateColumn As Boolean, _
-                   ByVal SelectedTabColumn As Boolean) As ZALRONIXColumn
+                   Optional ByVal CheckedTemplateColumn As Boolean = False, _
+                   Optional ByVal SelectedTabColumn As Boolean = False) As ZALRONIXColumn
 
         Dim objColumn As ZALRONIXColumn
 

@@ -618,7 +618,7 @@ ErrHandler:
         End If
         modMain.gobjMisc.WriteToDebugLogFile("   In ZALRONIXTopRpt::CreateEMRToDoListEntry: sRecipients = " & sRecipients)
 
-        oCommand = ReportDB.DBClient.DBDriver.CreateCommand(CommandType.StoredProcedure)
+        oCommand = ReportDB.DBClient.DBDriver.CreateCommand(CommandType.StoredProcedure, Nothing, "ng_add_todo_task")
         oCommand.CommandText = "ng_add_todo_task"
         oCommand.Connection = ReportDB.DBClient.DBConnection
 
@@ -736,7 +736,7 @@ ErrHandler:
             ReDim arrParams(13)
 
             If modMain.gobjMisc.SilentMode Then
-                oCommand = ReportDB.DBClient.DBDriver.CreateCommand(CommandType.StoredProcedure)
+                oCommand = ReportDB.DBClient.DBDriver.CreateCommand(CommandType.StoredProcedure, Nothing, "ng_add_task")
                 oCommand.CommandText = "ng_add_task"
                 oCommand.Connection = ReportDB.DBClient.DBConnection
 

@@ -485,7 +485,7 @@ L1:
                     ' Only scalar values become text. Objects, DBNull, arrays and user-defined
                     ' types are not written here.
                     If VarType(m_AVSTracking) <> VariantType.UserDefinedType And _
-                        Not IsReference(m_AVSTracking) And _
+                        Not (IsReference(m_AVSTracking) And Not TypeOf m_AVSTracking Is String) And _
                         Not IsDBNull(m_AVSTracking) And _
                         Not IsArray(m_AVSTracking) Then
                         sXML = sXML & "<" & sName

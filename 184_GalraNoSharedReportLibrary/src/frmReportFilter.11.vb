@@ -455,7 +455,7 @@ Partial Friend Class frmReportFilter
 		Dim Index As Short = cmdAddSqlInItem.GetIndex(eventSender)
 		Dim dlg As New frmSqlSearchItems
 		With dlg
-			.RptFilterType = GalraNo.Epm.Components.Reports.Misc.ReportFilterType.Text
+			.RptFilterType = GalraNo.Epm.Components.Reports.Misc.ReportFilterType.mmReportCharType
 			.ResultString = txtCustomChar(Index).Tag
 			dlg.ShowDialog(Me)
 			' Text shows ParseIN's form of the result. Tag keeps the full result string, which is
@@ -469,7 +469,7 @@ Partial Friend Class frmReportFilter
 		Dim Index As Short = cmdAddSqlInItemN.GetIndex(eventSender)
 		Dim dlg As New frmSqlSearchItems
 		With dlg
-			.RptFilterType = GalraNo.Epm.Components.Reports.Misc.ReportFilterType.Numeric
+			.RptFilterType = GalraNo.Epm.Components.Reports.Misc.ReportFilterType.mmReportNumericType
 			' Numeric lists keep the result string in Text only.
 			.ResultString = txtCustomInt(Index).Text
 			dlg.ShowDialog(Me)

@@ -654,14 +654,14 @@ ExitSub:
                     optReportType(0).Checked = True
                 End If
                 ' The sort and totals tabs are unavailable for summary reports.
-                tabFilter.TabEnabled(2) = False
-                tabFilter.TabEnabled(3) = False
+                tabFilter.set_TabEnabled(2, False)
+                tabFilter.set_TabEnabled(3, False)
             ElseIf Index = 0 Then
                 If Len(gcReport.ReportName) > 0 Then Me.Text = gcReport.ReportName
                 'Detailed report
                 gcTopReport.Reports.ReportType = ZALRONIXReports.GlobalReportType.Detail
-                tabFilter.TabEnabled(2) = True
-                tabFilter.TabEnabled(3) = True
+                tabFilter.set_TabEnabled(2, True)
+                tabFilter.set_TabEnabled(3, True)
                 cmdButton(2).Enabled = True
                 cmdButton(3).Enabled = True
             End If

@@ -371,9 +371,9 @@ Partial Friend Class frmReportFilter
         cmdPPatientSearchClear.Visible = Not gbEnterpriseLevel
         cmdPPatientSearch.Visible = Not gbEnterpriseLevel
         'GALRANO-37275  If not EnterpriseLevel hide related Filter Tabs
-        tabFilter.TabVisible(11) = gcReport.EnterpriseLevel
+        tabFilter.set_TabVisible(11, gcReport.EnterpriseLevel)
         If Not gcReport.EnterpriseLevel Then
-            tabFilter.TabVisible(14) = False
+            tabFilter.set_TabVisible(14, False)
         End If
         Exit Sub
 

@@ -197,7 +197,7 @@ ErrorHandler:
                 .ItemDataString(.ListCount - 1, Nothing) = gsPracticeID
                 .Checked(.ListCount - 1) = True
                 'No need to show Practice tab
-                tabFilter.TabVisible(11) = False
+                tabFilter.set_TabVisible(11, False)
             End If
             .AutoRespond = True
         End With
@@ -238,7 +238,7 @@ ErrorHandler:
     ''' arguments. objComboBox is late bound and must expose SelectedIndex.
     ''' </summary>
     Private Sub SetMinMaxValue(ByRef objComboBox As Object, ByRef eDataType As ValueDataType,
-        ByRef sValueFrom As String, ByRef sValueTo As String, ByRef bTemplateFilter As Boolean,
+        ByRef sValueFrom As String, ByRef sValueTo As String, Optional ByRef bTemplateFilter As Boolean = False,
         Optional ByRef iYear As Short = 0, Optional ByRef iMonth As Short = 0,
         Optional ByRef iDay As Short = 0, Optional ByRef eDateType As MITAREXReportColumns.DateType = 0,
         Optional ByRef iYearEntries As Short = 0, Optional ByRef iMonthEntries As Short = 0,

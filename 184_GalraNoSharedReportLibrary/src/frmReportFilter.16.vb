@@ -183,7 +183,7 @@ ErrorHandler:
         Dim PopUpScreen As New GalraNo.Shared.CmnDlgs.SearchModifier
         PopUpScreen.Init(cDBClient)
         PopUpScreen.SearchReturnMode = GalraNo.Shared.CmnDlgs.SearchModifier.SearchReturnModeDialog.Single
-        PopUpScreen.SearchType = GalraNo.Shared.CmnDlgs.SearchModifier.SearchTypeDialog.VFCReason
+        PopUpScreen.SearchType = GalraNo.Shared.CmnDlgs.SearchModifier.SearchTypeDialog.VFCReasons
         If Len(RestoreSQL) > 0 Then
             PopUpScreen.Show(RestoreSQL)
             XML = RestoreSQL
@@ -211,7 +211,7 @@ ErrorHandler:
         Dim PopUpScreen As New GalraNo.Shared.CmnDlgs.SearchModifier
         PopUpScreen.Init(cDBClient)
         PopUpScreen.SearchReturnMode = GalraNo.Shared.CmnDlgs.SearchModifier.SearchReturnModeDialog.Single
-        PopUpScreen.SearchType = GalraNo.Shared.CmnDlgs.SearchModifier.SearchTypeDialog.ProblemClinicalStatus
+        PopUpScreen.SearchType = GalraNo.Shared.CmnDlgs.SearchModifier.SearchTypeDialog.Problem_Clinical_Status
         If Len(RestoreSQL) > 0 Then
             PopUpScreen.Show(RestoreSQL)
             XML = RestoreSQL

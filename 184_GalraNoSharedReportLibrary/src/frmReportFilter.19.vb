@@ -28,8 +28,8 @@ Partial Friend Class frmReportFilter
         On Error GoTo Block_Err
 
 
-        Dim loTab As Epm.ZALRONIXTab
-        Dim loColumns As Epm.ZALRONIXColumns
+        Dim loTab As ZALRONIXTab
+        Dim loColumns As ZALRONIXColumns
         Dim liIndex As Short
         Dim lsObservValue0 As String
         Dim lsObservValue1 As String
@@ -90,7 +90,7 @@ Partial Friend Class frmReportFilter
         ' Immunization orders write to order_date, completion_date and the vaccine columns. Every
         ' other order type writes to coll_date_time, obs_date_time and the result columns. Each
         ' column set is written only on its own path.
-        If gcReport.Tabs.Item("Laboratory").OrderTypeSelect = Epm.ZALRONIXTab.OrderType.Immunization Then
+        If gcReport.Tabs.Item("Laboratory").OrderTypeSelect = ZALRONIXTab.OrderType.Immunization Then
             loColumns = gcReport.Tabs.Item("Laboratory").Columns
             ' The collection date's FieldValue is written only when the text parses as a date;
             ' otherwise the box is cleared and FieldValue is not written. The filter index, range
@@ -194,9 +194,9 @@ Partial Friend Class frmReportFilter
             ' agree for each result row.
             loColumns.Item("observ_value").ConvertToNumeric = (chkLResultValue.CheckState = CheckState.Checked)
             If loColumns.Item("observ_value").ConvertToNumeric Then
-                loColumns.Item("observ_value").DataType = Epm.ZALRONIXColumn.FieldType.Numeric_Field
+                loColumns.Item("observ_value").DataType = ZALRONIXColumn.FieldType.Numeric_Field
             Else
-                loColumns.Item("observ_value").DataType = Epm.ZALRONIXColumn.FieldType.Text_Field
+                loColumns.Item("observ_value").DataType = ZALRONIXColumn.FieldType.Text_Field
             End If
             loColumns.Item("observ_value").FieldFilter_Renamed = cboLFilter.Item(mePatientFilter.Laboratory_Result_Value).SelectedIndex
             lsObservValue0 = txtObservValue.Item(0).Text.ToString
@@ -223,13 +223,13 @@ Partial Friend Class frmReportFilter
             ' logged and execution resumes at the filter line. Index 0 means no abnormal-flag
             ' filter; a higher index sets Equals_Filter.
             loColumns.Item("abnorm_flags").FieldValue = cmbLAbnormal.Item(0).SelectedItem.ToString()
-            loColumns.Item("abnorm_flags").FieldFilter_Renamed = (IIf(cmbLAbnormal.Item(0).SelectedIndex > 0, Epm.ZALRONIXColumn.FieldFilter.Equals_Filter, 0))
+            loColumns.Item("abnorm_flags").FieldFilter_Renamed = (IIf(cmbLAbnormal.Item(0).SelectedIndex > 0, ZALRONIXColumn.FieldFilter.Equals_Filter, 0))
 
             loColumns.Item("observ_value1").ConvertToNumeric = (chkLResultValue.CheckState = CheckState.Checked)
             If loColumns.Item("observ_value1").ConvertToNumeric Then
-                loColumns.Item("observ_value1").DataType = Epm.ZALRONIXColumn.FieldType.Numeric_Field
+                loColumns.Item("observ_value1").DataType = ZALRONIXColumn.FieldType.Numeric_Field
             Else
-                loColumns.Item("observ_value1").DataType = Epm.ZALRONIXColumn.FieldType.Text_Field
+                loColumns.Item("observ_value1").DataType = ZALRONIXColumn.FieldType.Text_Field
             End If
             loColumns.Item("observ_value1").FieldFilter_Renamed = cboLFilter.Item(mePatientFilter.Laboratory_Result_Value1).SelectedIndex
             lsObservValue1 = txtObservValue.Item(1).Text.ToString
@@ -246,13 +246,13 @@ Partial Friend Class frmReportFilter
             loColumns.Item("result_desc1").FieldValue = cboLabTestResult.Item(1).Text
             loColumns.Item("result_desc1").FieldFilter_Renamed = IIf(loColumns.Item("result_desc1").FieldValue.ToString = "<none>", 0, 1)
             loColumns.Item("abnorm_flags1").FieldValue = cmbLAbnormal.Item(1).SelectedItem.ToString()
-            loColumns.Item("abnorm_flags1").FieldFilter_Renamed = (IIf(cmbLAbnormal.Item(1).SelectedIndex > 0, Epm.ZALRONIXColumn.FieldFilter.Equals_Filter, 0))
+            loColumns.Item("abnorm_flags1").FieldFilter_Renamed = (IIf(cmbLAbnormal.Item(1).SelectedIndex > 0, ZALRONIXColumn.FieldFilter.Equals_Filter, 0))
 
             loColumns.Item("observ_value2").ConvertToNumeric = (chkLResultValue.CheckState = CheckState.Checked)
             If loColumns.Item("observ_value2").ConvertToNumeric Then
-                loColumns.Item("observ_value2").DataType = Epm.ZALRONIXColumn.FieldType.Numeric_Field
+                loColumns.Item("observ_value2").DataType = ZALRONIXColumn.FieldType.Numeric_Field
             Else
-                loColumns.Item("observ_value2").DataType = Epm.ZALRONIXColumn.FieldType.Text_Field
+                loColumns.Item("observ_value2").DataType = ZALRONIXColumn.FieldType.Text_Field
             End If
             loColumns.Item("observ_value2").FieldFilter_Renamed = cboLFilter.Item(mePatientFilter.Laboratory_Result_Value2).SelectedIndex
             lsObservValue2 = txtObservValue.Item(2).Text.ToString
@@ -269,13 +269,13 @@ Partial Friend Class frmReportFilter
             loColumns.Item("result_desc2").FieldValue = cboLabTestResult.Item(2).Text
             loColumns.Item("result_desc2").FieldFilter_Renamed = IIf(loColumns.Item("result_desc2").FieldValue.ToString = "<none>", 0, 1)
             loColumns.Item("abnorm_flags2").FieldValue = cmbLAbnormal.Item(2).SelectedItem.ToString()
-            loColumns.Item("abnorm_flags2").FieldFilter_Renamed = (IIf(cmbLAbnormal.Item(2).SelectedIndex > 0, Epm.ZALRONIXColumn.FieldFilter.Equals_Filter, 0))
+            loColumns.Item("abnorm_flags2").FieldFilter_Renamed = (IIf(cmbLAbnormal.Item(2).SelectedIndex > 0, ZALRONIXColumn.FieldFilter.Equals_Filter, 0))
 
             loColumns.Item("observ_value3").ConvertToNumeric = (chkLResultValue.CheckState = CheckState.Checked)
             If loColumns.Item("observ_value3").ConvertToNumeric Then
-                loColumns.Item("observ_value3").DataType = Epm.ZALRONIXColumn.FieldType.Numeric_Field
+                loColumns.Item("observ_value3").DataType = ZALRONIXColumn.FieldType.Numeric_Field
             Else
-                loColumns.Item("observ_value3").DataType = Epm.ZALRONIXColumn.FieldType.Text_Field
+                loColumns.Item("observ_value3").DataType = ZALRONIXColumn.FieldType.Text_Field
             End If
             loColumns.Item("observ_value3").FieldFilter_Renamed = cboLFilter.Item(mePatientFilter.Laboratory_Result_Value3).SelectedIndex
             lsObservValue3 = txtObservValue.Item(3).Text.ToString
@@ -295,7 +295,7 @@ Partial Friend Class frmReportFilter
             loColumns.Item("abnorm_flags3").FieldValue = cmbLAbnormal.Item(3).SelectedItem.ToString()
             ' This row uses <> 0 rather than > 0, so an index of -1 (no selection) also sets
             ' Equals_Filter here.
-            loColumns.Item("abnorm_flags3").FieldFilter_Renamed = (IIf(cmbLAbnormal.Item(3).SelectedIndex <> 0, Epm.ZALRONIXColumn.FieldFilter.Equals_Filter, 0))
+            loColumns.Item("abnorm_flags3").FieldFilter_Renamed = (IIf(cmbLAbnormal.Item(3).SelectedIndex <> 0, ZALRONIXColumn.FieldFilter.Equals_Filter, 0))
 
             loColumns.Item(LAB_ID).XML = msLabIDXML
             loColumns.Item(LAB_ID).RestoreSQL = msLabIDRestoreSQL
@@ -308,7 +308,7 @@ Partial Friend Class frmReportFilter
             ' A checked canceled-order box stores 1 with Equals_Filter. When unchecked, the value
             ' is 0 and no filter is applied.
             loColumns.Item("ngn_status").FieldValue = IIf(Me.chkLCanceledOrder.CheckState = CheckState.Checked, 1, 0)
-            loColumns.Item("ngn_status").FieldFilter_Renamed = IIf(Me.chkLCanceledOrder.CheckState = CheckState.Checked, Epm.ZALRONIXColumn.FieldFilter.Equals_Filter, Epm.ZALRONIXColumn.FieldFilter.None_Filter)
+            loColumns.Item("ngn_status").FieldFilter_Renamed = IIf(Me.chkLCanceledOrder.CheckState = CheckState.Checked, ZALRONIXColumn.FieldFilter.Equals_Filter, ZALRONIXColumn.FieldFilter.None_Filter)
 
             loColumns.Item("test_status").FieldValue = Me.cboLTestStatus.Text
             loColumns.Item("test_status").FieldFilter_Renamed = Me.cboLIncludeExclude.SelectedIndex

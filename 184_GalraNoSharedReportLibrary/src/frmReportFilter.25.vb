@@ -198,7 +198,7 @@ UpdateGlobalPractice_Error:
         'ver 5.10.1
         'need to set search type for Problems tab
         If TabName = "Problems" Then
-            diagSearch.SearchType = SearchModifier.SearchTypeDialog.ProblemsOnly
+            diagSearch.SearchType = GalraNo.Shared.CmnDlgs.SearchModifier.SearchTypeDialog.PatientProblems
         End If
 
         With gcReport.Tabs.Item(TabName).SelectedSQLs().Item(Index)

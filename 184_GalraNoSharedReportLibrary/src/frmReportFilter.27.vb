@@ -43,7 +43,7 @@ Partial Friend Class frmReportFilter
 			.Items.Clear()
 			.Columns.Clear()
 
-            .Columns.Add("", "Template Name", VB6.TwipsToPixelsX(2000))
+            .Columns.Add("", "Template Name", CInt(VB6.TwipsToPixelsX(2000)))
 		End With
 			
 		If Not gcReport Is Nothing Then

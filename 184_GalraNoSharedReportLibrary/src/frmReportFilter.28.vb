@@ -33,72 +33,72 @@ Partial Friend Class frmReportFilter
         EMRFormatSQLWhereExp = String.Empty
 
         Select Case yType
-            Case ReportFilterType.Date
+            Case ReportFilterType.mmReportDateType
                 Select Case yExp
-                    Case ReportFilter.Equals
+                    Case ReportFilter.mmReportEqual
                         strSQL = strSQL & sColumn & " = "
-                    Case ReportFilter.Not_Equals
+                    Case ReportFilter.mmReportNotEqual
                         strSQL = strSQL & sColumn & " <> "
-                    Case ReportFilter.Greater_Than
+                    Case ReportFilter.mmReportGreater
                         strSQL = strSQL & sColumn & " > "
-                    Case ReportFilter.Less_Than
+                    Case ReportFilter.mmReportLess
                         strSQL = strSQL & sColumn & " < "
-                    Case ReportFilter.GreaterEqual
+                    Case ReportFilter.mmReportGreaterAndEqual
                         strSQL = strSQL & sColumn & " >= "
-                    Case ReportFilter.LessEqual
+                    Case ReportFilter.mmReportLessAndEqual
                         strSQL = strSQL & sColumn & " <= "
-                    Case ReportFilter.Between
+                    Case ReportFilter.mmReportBetween
                         mobjUtility.ParseDate(sData, sDate1, sDate2)
                         strSQL = strSQL & sColumn & " >= '" & Replace(sDate1, "'", "''") & "' AND " & sColumn & " <= '" & Replace(sDate2, "'", "''") & "'"
                     Case Else
                         Exit Function
                 End Select
 
-            Case ReportFilterType.Text, ReportFilterType.Memo, ReportFilterType.ComboBox
+            Case ReportFilterType.mmReportCharType, ReportFilterType.Memo, ReportFilterType.ComboBox
                 Select Case yExp
-                    Case ReportFilter.Equals
+                    Case ReportFilter.mmReportEqual
                         strSQL = strSQL & sColumn & " = "
-                    Case ReportFilter.Not_Equals
+                    Case ReportFilter.mmReportNotEqual
                         strSQL = strSQL & sColumn & " <> "
-                    Case ReportFilter.Greater_Than
+                    Case ReportFilter.mmReportGreater
                         strSQL = strSQL & sColumn & " > "
-                    Case ReportFilter.Less_Than
+                    Case ReportFilter.mmReportLess
                         strSQL = strSQL & sColumn & " < "
-                    Case ReportFilter.Like, ReportFilter.NotLike
+                    Case ReportFilter.mmReportLike, ReportFilter.NotLike
                         strSQL = strSQL & sColumn & " Like "
-                    Case ReportFilter.GreaterEqual
+                    Case ReportFilter.mmReportGreaterAndEqual
                         strSQL = strSQL & sColumn & " >= "
-                    Case ReportFilter.LessEqual
+                    Case ReportFilter.mmReportLessAndEqual
                         strSQL = strSQL & sColumn & " <= "
-                    Case ReportFilter.Between
+                    Case ReportFilter.mmReportBetween
                         mobjUtility.ParseDate(sData, sDate1, sDate2)
                         strSQL = strSQL & sColumn & " >= '" & Replace(sDate1, "'", "''") & "' AND " & sColumn & " <= '" & Replace(sDate2, "'", "''") & "'"
-                    Case ReportFilter.In_KeyWord
+                    Case ReportFilter.mmReportIN
                         strSQL &= sColumn & " IN (" & mobjUtility.ParseIN(sData, CByte(yType)) & ")"
-                    Case ReportFilter.NotIn_KeyWord
+                    Case ReportFilter.mmReportNotIN
                         strSQL &= sColumn & " Not IN (" & mobjUtility.ParseIN(sData, CByte(yType)) & ")"
                     Case Else
                         Exit Function
                 End Select
 
-            Case ReportFilterType.Numeric, ReportFilterType.Sequence, ReportFilterType.ComputedNumeric
+            Case ReportFilterType.mmReportNumericType, ReportFilterType.Sequence, ReportFilterType.ComputedNumeric
 
                 Select Case yExp
-                    Case ReportFilter.Equals
+                    Case ReportFilter.mmReportEqual
                         strSQL = strSQL & sColumn & " = "
-                    Case ReportFilter.Not_Equals
+                    Case ReportFilter.mmReportNotEqual
                         strSQL = strSQL & sColumn & " <> "
-                    Case ReportFilter.Greater_Than
+                    Case ReportFilter.mmReportGreater
                         strSQL = strSQL & sColumn & " > "
-                    Case ReportFilter.Less_Than
+                    Case ReportFilter.mmReportLess
                         strSQL = strSQL & sColumn & " < "
-                    Case ReportFilter.GreaterEqual
+                    Case ReportFilter.mmReportGreaterAndEqual
                         strSQL = strSQL & sColumn & " >= "
-                    Case ReportFilter.LessEqual
+                    Case ReportFilter.mmReportLessAndEqual
                         strSQL = strSQL & sColumn & " <= "
-                    Case ReportFilter.In_KeyWord
+                    Case ReportFilter.mmReportIN
                         strSQL &= sColumn & " IN (" & mobjUtility.ParseIN(sData, CByte(yType)) & ")"
-                    Case ReportFilter.NotIn_KeyWord
+                    Case ReportFilter.mmReportNotIN
                         strSQL &= sColumn & " Not IN (" & mobjUtility.ParseIN(sData, CByte(yType)) & ")"
                     Case Else
                         Exit Function
@@ -108,10 +108,10 @@ Partial Friend Class frmReportFilter
                 Exit Function
         End Select
 
-        If (yExp <> ReportFilter.Between) And (yExp <> ReportFilter.In_KeyWord) And (yExp <> ReportFilter.NotIn_KeyWord) Then
+        If (yExp <> ReportFilter.mmReportBetween) And (yExp <> ReportFilter.mmReportIN) And (yExp <> ReportFilter.mmReportNotIN) Then
             Select Case yType
-                Case ReportFilterType.Text, ReportFilterType.Memo, ReportFilterType.ComboBox, ReportFilterType.Date
-                    If UCase(Strings.Right(Trim(strSQL), 4)) = "LIKE" And yExp = ReportFilter.Like Then
+                Case ReportFilterType.mmReportCharType, ReportFilterType.Memo, ReportFilterType.ComboBox, ReportFilterType.mmReportDateType
+                    If UCase(Strings.Right(Trim(strSQL), 4)) = "LIKE" And yExp = ReportFilter.mmReportLike Then
                         strSQL = strSQL & "'" & Replace(sData, "'", "''") & "%' "
                     ElseIf UCase(Strings.Right(Trim(strSQL), 4)) = "LIKE" And yExp = ReportFilter.NotLike Then
                         strSQL = strSQL & "'%" & Replace(sData, "'", "''") & "%' "
@@ -120,7 +120,7 @@ Partial Friend Class frmReportFilter
 
                     End If
 
-                Case ReportFilterType.Numeric, ReportFilterType.Sequence, ReportFilterType.ComputedNumeric
+                Case ReportFilterType.mmReportNumericType, ReportFilterType.Sequence, ReportFilterType.ComputedNumeric
                     If Len(sData) > 0 Then strSQL = strSQL & sData & " "
                 Case Else
                     Exit Function
@@ -130,7 +130,7 @@ Partial Friend Class frmReportFilter
         EMRFormatSQLWhereExp = strSQL
     End Function
 
-	Private Sub cmdResultSQLWhere_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cmdResultSQLWhere_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResultSQLWhere.Click
 		Dim fSQLWhere As New frmSQLWhere
 
         msResultWhere = GetWhereSQL()
@@ -139,14 +139,14 @@ Partial Friend Class frmReportFilter
 		fSQLWhere = Nothing
     End Sub
 
-    Private Sub cmdMDiagnosisSearch_Click(sender As Object, e As EventArgs)
+    Private Sub cmdMDiagnosisSearch_Click(sender As Object, e As EventArgs) Handles cmdMDiagnosisSearch.Click
         SearchColumnXML( _
             gcReport.Tabs("Medication").Columns("diagnosis_code"), _
             msMedDiagnosisXML, msMedDiagnosisSQL, msMedDiagnosisRestoreSQL, ColumnSearch.MedicationDiagnosis)
         LoadSearchCombo(True, cboMDiagnosis, msMedDiagnosisSQL, DATA, True)
     End Sub
 
-	Private Sub trvLogicalGroupMembers_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
+	Private Sub trvLogicalGroupMembers_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles trvLogicalGroupMembers.NodeMouseClick
 		Dim objNode As TreeNode
 		If e.Node.Parent Is Nothing Then
 			For Each objNode In e.Node.Nodes
@@ -156,7 +156,7 @@ Partial Friend Class frmReportFilter
 			If e.Node.Checked = False Then e.Node.Parent.Checked = False
 		End If
 	End Sub
-	Private Sub trvLogicalGroupMembers_NodeMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
+	Private Sub trvLogicalGroupMembers_NodeMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles trvLogicalGroupMembers.NodeMouseDoubleClick
         With e.Node
             If .Text Is Nothing Then
                 Exit Sub
@@ -186,7 +186,7 @@ Partial Friend Class frmReportFilter
         End With
 	End Sub
 
-	Private Sub cmdClearLogicalGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cmdClearLogicalGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClearLogicalGroup.Click
 		msResultWhere = String.Empty
 		gcReport.Where = String.Empty
 		dgrdSingleGroup.Rows.Clear()
@@ -198,12 +198,12 @@ Partial Friend Class frmReportFilter
 		gcReport.Where = String.Empty
 	End Sub
 
-	Private Sub cmdPSearchProviderReffering_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cmdPSearchProviderReffering_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPSearchProviderReffering.Click
 		SearchColumnXML(gcReport.Tabs("Procedure").Columns("referring_provider_name"), msPProviderReferralXML, msPProviderReferralSql, msPProviderReferralRestoreSQL, ColumnSearch.ProviderSearch)
 		LoadSearchCombo(True, cboPProviderReferral, msPProviderReferralSql, DESCRIPTION, True)
 	End Sub
 
-	Private Sub cmdMDiagnosisClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cmdMDiagnosisClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMDiagnosisClear.Click
 		ClearMedicationDiagnosis()
 	End Sub
 
@@ -287,12 +287,12 @@ LateBindingErrorHandler:
         Resume PopulateVaccineStatusExit
 
     End Sub
-	Private Sub cboLIncludeExclude_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub cboLIncludeExclude_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLIncludeExclude.TextChanged
 		If cboLIncludeExclude.SelectedIndex = 0 Then
 			cboLTestStatus.SelectedIndex = 0
 		End If
 	End Sub
-	Private Sub chkLIncludeOrderNoResults_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub chkLIncludeOrderNoResults_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkLIncludeOrderNoResults.CheckStateChanged
 		If IsInitializing Then Exit Sub
 		'Force these to be unchecked
 		If chkLIncludeOrderNoResults.CheckState = System.Windows.Forms.CheckState.Checked Then
@@ -302,7 +302,7 @@ LateBindingErrorHandler:
         End If
 	End Sub
 
-	Private Sub cmdAddSqlInItemD_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub cmdAddSqlInItemD_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAddSqlInItemD.Click
 		Dim Index As Short = cmdAddSqlInItemD.GetIndex(eventSender)
 		Dim Frm As New frmSqlSearchItems
 		With Frm
@@ -426,7 +426,7 @@ LateBindingErrorHandler:
 
 	End Function
 
-	Private Sub CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+	Private Sub CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgrdSPColumns.CellValueChanged
 		If e.ColumnIndex = 1 Then
 			If "<none>" = dgrdSPColumns.Rows(e.RowIndex).Cells(1).Value.ToString Then dgrdSPColumns.Rows(e.RowIndex).Cells(2).Value = ""
 		End If

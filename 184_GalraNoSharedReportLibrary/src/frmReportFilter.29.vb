@@ -567,11 +567,11 @@ Err:
             ' Tab 3 is never changed here. Tabs 2 and 14 always end up enabled, even when
             ' blnEnabled is False. The tab control must have at least 15 tabs for TabEnabled(14).
             If C <> 3 Then
-                tabFilter.TabEnabled(C) = blnEnabled
+                tabFilter.set_TabEnabled(C, blnEnabled)
             End If
         Next
-        tabFilter.TabEnabled(14) = True
-        tabFilter.TabEnabled(2) = True
+        tabFilter.set_TabEnabled(14, True)
+        tabFilter.set_TabEnabled(2, True)
 
     End Sub
 

@@ -124,7 +124,7 @@ EndSub:
         objSearchMods = New SearchModifier 'init cSearchMod
         objSearchMods.Init(cDBClient)
         objSearchMods.SearchReturnMode = NGSearchDialogs.RETURN_MODE._xml
-        objSearchMods.SearchType = SearchModifier.SearchTypeDialog.sdStringSearch
+        objSearchMods.SearchType = GalraNo.Shared.CmnDlgs.SearchModifier.SearchTypeDialog.sdStringSearch
 
         If Not String.IsNullOrEmpty(RestoreSQL) Then
             'use current sql to pre pop search

@@ -46,22 +46,22 @@ Partial Friend Class frmReportFilter
             .Columns = 6
             ' Column 0 is hidden and holds the macColumns index of the row. MMUpdateFilterSort
             ' reads it back to map rows to columns, so it must stay first.
-            .set_ColumnWidth(0, 0)
-            .set_ColumnWidth(1, 115)
-            .set_ColumnWidth(2, 67)
-            .set_ColumnWidth(3, 73)
-            .set_ColumnWidth(4, 60)
-            .set_ColumnWidth(5, 7)
+            .ColumnWidth(0) = 0
+            .ColumnWidth(1) = 115
+            .ColumnWidth(2) = 67
+            .ColumnWidth(3) = 73
+            .ColumnWidth(4) = 60
+            .ColumnWidth(5) = 7
 
-            .set_ColumnText(0, String.Empty)
-            .set_ColumnText(1, "Column")
-            .set_ColumnText(2, "Ascending")
-            .set_ColumnText(3, "Descending")
-            .set_ColumnText(4, "Group By")
-            .set_ColumnText(5, "Page Break")
+            .ColumnText(0) = String.Empty
+            .ColumnText(1) = "Column"
+            .ColumnText(2) = "Ascending"
+            .ColumnText(3) = "Descending"
+            .ColumnText(4) = "Group By"
+            .ColumnText(5) = "Page Break"
 
-            .set_ColumnStyle(4, 32768)
-            .set_ColumnStyle(5, 32768)
+            .ColumnStyle(4) = 32768
+            .ColumnStyle(5) = 32768
             .SetHeader()
             .RecalcHorizontalExtent()
             .AutoRespond = False
@@ -74,10 +74,10 @@ Partial Friend Class frmReportFilter
                 If macColumns(iCtr).ColumnWidth >= 0 And macColumns(iCtr).ColumnName <> String.Empty And macColumns(iCtr).FilterColumn <> String.Empty And macColumns(iCtr).SortOrder > 0 Then
                     .AddItem(iCtr & vbTab & macColumns(iCtr).ColumnName & vbTab & String.Empty & vbTab & String.Empty & vbTab & String.Empty & vbTab & String.Empty, -333)
                     AddedItem = CType(.ListCount - 1, Short)
-                    .set_CellPicture(AddedItem, 2, vbNullString, Nothing)
-                    .set_CellPicture(AddedItem, 3, vbNullString, Nothing)
-                    .set_CellPicture(AddedItem, 4, vbNullString, Nothing)
-                    .set_CellPicture(AddedItem, 5, vbNullString, Nothing)
+                    .CellPicture(AddedItem, 2, vbNullString) = Nothing
+                    .CellPicture(AddedItem, 3, vbNullString) = Nothing
+                    .CellPicture(AddedItem, 4, vbNullString) = Nothing
+                    .CellPicture(AddedItem, 5, vbNullString) = Nothing
                     Dim NewFilterOrder As Boolean = False
                     If macColumns(iCtr).SortOrder > 0 Then
                         'Existing order
@@ -89,29 +89,29 @@ Partial Friend Class frmReportFilter
                             If NewFilterOrder Then
                                 ' After a move the row sits at SortOrder - 1, so the tick is
                                 ' placed there rather than at AddedItem.
-                                .set_CellPicture(macColumns(iCtr).SortOrder - 1, 2, vbNullString, CType(pCheck, Object))
-                                .set_CellPictureAlign(macColumns(iCtr).SortOrder - 1, 2, vbNullString, PictureHAlignments.CenterAlign)
+                                .CellPicture(macColumns(iCtr).SortOrder - 1, 2, vbNullString) = CType(pCheck, Object)
+                                .CellPictureAlign(macColumns(iCtr).SortOrder - 1, 2, vbNullString) = PictureHAlignments.Center
                             Else
-                                .set_CellPicture(AddedItem, 2, vbNullString, CType(pCheck, Object))
-                                .set_CellPictureAlign(AddedItem, 2, vbNullString, PictureHAlignments.CenterAlign)
+                                .CellPicture(AddedItem, 2, vbNullString) = CType(pCheck, Object)
+                                .CellPictureAlign(AddedItem, 2, vbNullString) = PictureHAlignments.Center
                             End If
                         Else
                             If NewFilterOrder Then
-                                .set_CellPicture(macColumns(iCtr).SortOrder - 1, 3, vbNullString, CType(pCheck, Object))
-                                .set_CellPictureAlign(macColumns(iCtr).SortOrder - 1, 3, vbNullString, PictureHAlignments.CenterAlign)
+                                .CellPicture(macColumns(iCtr).SortOrder - 1, 3, vbNullString) = CType(pCheck, Object)
+                                .CellPictureAlign(macColumns(iCtr).SortOrder - 1, 3, vbNullString) = PictureHAlignments.Center
                             Else
-                                .set_CellPicture(AddedItem, 3, vbNullString, CType(pCheck, Object))
-                                .set_CellPictureAlign(AddedItem, 3, vbNullString, PictureHAlignments.CenterAlign)
+                                .CellPicture(AddedItem, 3, vbNullString) = CType(pCheck, Object)
+                                .CellPictureAlign(AddedItem, 3, vbNullString) = PictureHAlignments.Center
                             End If
                         End If
                     End If
                     If macColumns(iCtr).ColumnGroupBy Then
-                        .set_CellPicture(AddedItem, 4, vbNullString, CType(pCheck, Object))
-                        .set_CellPictureAlign(AddedItem, 4, vbNullString, PictureHAlignments.CenterAlign)
+                        .CellPicture(AddedItem, 4, vbNullString) = CType(pCheck, Object)
+                        .CellPictureAlign(AddedItem, 4, vbNullString) = PictureHAlignments.Center
                     End If
                     If macColumns(iCtr).PageBreak Then
-                        .set_CellPicture(AddedItem, 5, vbNullString, CType(pCheck, Object))
-                        .set_CellPictureAlign(AddedItem, 5, vbNullString, PictureHAlignments.CenterAlign)
+                        .CellPicture(AddedItem, 5, vbNullString) = CType(pCheck, Object)
+                        .CellPictureAlign(AddedItem, 5, vbNullString) = PictureHAlignments.Center
                     End If
                     ' Only DatePick, Monthly, ToFrom, Quarterly and ListRange columns keep blank
                     ' Group By and Page Break text. Every other filter type shows mmNoTotal in
@@ -122,26 +122,26 @@ Partial Friend Class frmReportFilter
                         And macColumns(iCtr).FilterType <> eFilterType.Quarterly _
                         And macColumns(iCtr).FilterType <> eFilterType.ListRange Then
 
-                        .set_CellText(AddedItem, 4, mmNoTotal)
-                        .set_CellText(AddedItem, 5, mmNoTotal)
+                        .CellText(AddedItem, 4) = mmNoTotal
+                        .CellText(AddedItem, 5) = mmNoTotal
 
                     End If
                     If macColumns(iCtr).ColumnGroupBy Then
                         If NewFilterOrder Then
                             ' A grouped column must also be sorted. If neither Ascending nor
                             ' Descending is ticked, Ascending is ticked for it.
-                            If TypeOf (.get_CellPicture(macColumns(iCtr).SortOrder - 1, 2, vbNullString)) Is MITAREXListBox.MITAREXNullImage _
-                                  And TypeOf (.get_CellPicture(macColumns(iCtr).SortOrder - 1, 3, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
+                            If TypeOf (.CellPicture(macColumns(iCtr).SortOrder - 1, 2, vbNullString)) Is MITAREXListBox.MITAREXNullImage _
+                                  And TypeOf (.CellPicture(macColumns(iCtr).SortOrder - 1, 3, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
 
-                                .set_CellPicture(macColumns(iCtr).SortOrder - 1, 2, vbNullString, CType(pCheck, Object))
-                                .set_CellPictureAlign(macColumns(iCtr).SortOrder - 1, 2, vbNullString, PictureHAlignments.CenterAlign)
+                                .CellPicture(macColumns(iCtr).SortOrder - 1, 2, vbNullString) = CType(pCheck, Object)
+                                .CellPictureAlign(macColumns(iCtr).SortOrder - 1, 2, vbNullString) = PictureHAlignments.Center
                             End If
                         Else
-                            If TypeOf (.get_CellPicture(AddedItem, 2, vbNullString)) Is MITAREXListBox.MITAREXNullImage _
-                                  And TypeOf (.get_CellPicture(AddedItem, 3, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
+                            If TypeOf (.CellPicture(AddedItem, 2, vbNullString)) Is MITAREXListBox.MITAREXNullImage _
+                                  And TypeOf (.CellPicture(AddedItem, 3, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
 
-                                .set_CellPicture(AddedItem, 2, vbNullString, CType(pCheck, Object))
-                                .set_CellPictureAlign(AddedItem, 2, vbNullString, PictureHAlignments.CenterAlign)
+                                .CellPicture(AddedItem, 2, vbNullString) = CType(pCheck, Object)
+                                .CellPictureAlign(AddedItem, 2, vbNullString) = PictureHAlignments.Center
                             End If
                         End If
                     End If
@@ -154,15 +154,15 @@ Partial Friend Class frmReportFilter
                 If macColumns(iCtr).ColumnWidth >= 0 And macColumns(iCtr).ColumnName <> String.Empty And macColumns(iCtr).FilterColumn <> String.Empty And macColumns(iCtr).SortOrder <= 0 Then
                     .AddItem(iCtr & vbTab & macColumns(iCtr).ColumnName & vbTab & String.Empty & vbTab & String.Empty & vbTab & String.Empty & vbTab & String.Empty, -333)
                     AddedItem = CType(.ListCount - 1, Short)
-                    .set_CellPicture(AddedItem, 4, vbNullString, Nothing)
-                    .set_CellPicture(AddedItem, 5, vbNullString, Nothing)
+                    .CellPicture(AddedItem, 4, vbNullString) = Nothing
+                    .CellPicture(AddedItem, 5, vbNullString) = Nothing
                     If macColumns(iCtr).ColumnGroupBy Then
-                        .set_CellPicture(AddedItem, 4, vbNullString, CType(pCheck, Object))
-                        .set_CellPictureAlign(AddedItem, 4, vbNullString, PictureHAlignments.CenterAlign)
+                        .CellPicture(AddedItem, 4, vbNullString) = CType(pCheck, Object)
+                        .CellPictureAlign(AddedItem, 4, vbNullString) = PictureHAlignments.Center
                     End If
                     If macColumns(iCtr).PageBreak Then
-                        .set_CellPicture(AddedItem, 5, vbNullString, CType(pCheck, Object))
-                        .set_CellPictureAlign(AddedItem, 5, vbNullString, PictureHAlignments.CenterAlign)
+                        .CellPicture(AddedItem, 5, vbNullString) = CType(pCheck, Object)
+                        .CellPictureAlign(AddedItem, 5, vbNullString) = PictureHAlignments.Center
                     End If
                     If macColumns(iCtr).FilterType <> eFilterType.DatePick _
                         And macColumns(iCtr).FilterType <> eFilterType.Monthly _
@@ -170,8 +170,8 @@ Partial Friend Class frmReportFilter
                         And macColumns(iCtr).FilterType <> eFilterType.Quarterly _
                         And macColumns(iCtr).FilterType <> eFilterType.ListRange Then
 
-                        .set_CellText(AddedItem, 4, mmNoTotal)
-                        .set_CellText(AddedItem, 5, mmNoTotal)
+                        .CellText(AddedItem, 4) = mmNoTotal
+                        .CellText(AddedItem, 5) = mmNoTotal
 
                     End If
                 End If
@@ -218,7 +218,7 @@ ERRHandler:
             ' Each grouped row moves to just after the previous grouped one, so grouped rows keep
             ' their relative order. Rows A, B(group), C(group) become B, C, A. Rows after iCtr are
             ' not shifted, so none is skipped.
-            If Not TypeOf (objListbox.get_CellPicture(iCtr, 4, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
+            If Not TypeOf (objListbox.CellPicture(iCtr, 4, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
                 objListbox.MoveItem(iCtr, lFilterOrderLast, False)
                 lFilterOrderLast = lFilterOrderLast + 1
             End If
@@ -246,14 +246,14 @@ ERRHandler:
                 macColumns(iCtr1).PageBreak = False
 
                 ' UPGRADE_WARNING: Couldn't resolve default property of object objListbox.get_CellPicture. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                If Not TypeOf (.get_CellPicture(iCtr, 2, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
+                If Not TypeOf (.CellPicture(iCtr, 2, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
                     ' SortOrder counts 1, 2, 3 over ticked rows in grid order, so grouped rows get
                     ' the lowest numbers. If both boxes are ticked, Ascending wins.
                     lFilterOrderLast = lFilterOrderLast + 1
                     macColumns(iCtr1).SortOrder = lFilterOrderLast
                     mbSort = True
                     'UPGRADE_WARNING: Couldn't resolve default property of object objListbox.get_CellPicture. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                ElseIf Not TypeOf (.get_CellPicture(iCtr, 3, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
+                ElseIf Not TypeOf (.CellPicture(iCtr, 3, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
                     lFilterOrderLast = lFilterOrderLast + 1
                     macColumns(iCtr1).SortOrder = lFilterOrderLast
                     macColumns(iCtr1).SortAsc = False
@@ -261,13 +261,13 @@ ERRHandler:
                 End If
 
                 'UPGRADE_WARNING: Couldn't resolve default property of object objListbox.get_CellPicture. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                If Not TypeOf (.get_CellPicture(iCtr, 4, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
+                If Not TypeOf (.CellPicture(iCtr, 4, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
                     ' Group By alone counts as a sort choice. Page Break is read only on a grouped
                     ' row, so a page break on an ungrouped row is dropped.
                     macColumns(iCtr1).ColumnGroupBy = True
                     mbSort = True
                     'UPGRADE_WARNING: Couldn't resolve default property of object objListbox.get_CellPicture. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    If Not TypeOf (.get_CellPicture(iCtr, 5, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
+                    If Not TypeOf (.CellPicture(iCtr, 5, vbNullString)) Is MITAREXListBox.MITAREXNullImage Then
                         macColumns(iCtr1).PageBreak = True
                     End If
                 End If
@@ -607,7 +607,7 @@ ERRHandler:
                     End If
 
                     'UPGRADE_WARNING: Couldn't resolve default property of object objListbox.get_Checked. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    If Not .get_Checked(iCtr) Then
+                    If Not .Checked(iCtr) Then
                         'UPGRADE_WARNING: Couldn't resolve default property of object macColumns().ColumnWidth. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                         macColumns(iColumn).ColumnWidth = 0
                         macColumns(iColumn).Checked = False

@@ -498,19 +498,19 @@ ErrHandler:
             If cboCustomFilterExp(iNumFields).ListIndex < 0 Then Exit Function
             Select Case yType
                 Case eReportDateFilterType
-                    MMGetCustomFilterFieldData = gobjODBC.DBFormat(txtCustomDate(iField).CtlText, TransTypeFormat.eDateTime, False)
+                    MMGetCustomFilterFieldData = gobjODBC.DBFormat(txtCustomDate(iField).CtlText, TransTypeFormat.MMFormatDateTime, False)
                     ' When the single date comes back as eight underscores, the range boxes are
                     ' read instead and joined as "from,to". An empty from value returns empty, and
                     ' the to box is then not read.
                     If MMGetCustomFilterFieldData = "________" Then
-                        MMGetCustomFilterFieldData = gobjODBC.DBFormat(txtCustomDateFrom.Item(iField).Text, TransTypeFormat.eDateTime, False)
+                        MMGetCustomFilterFieldData = gobjODBC.DBFormat(txtCustomDateFrom.Item(iField).Text, TransTypeFormat.MMFormatDateTime, False)
                         If Len(MMGetCustomFilterFieldData) > 0 Then
-                            MMGetCustomFilterFieldData = MMGetCustomFilterFieldData & "," & gobjODBC.DBFormat(txtCustomDateTo.Item(iField).Text, TransTypeFormat.eDateTime, False)
+                            MMGetCustomFilterFieldData = MMGetCustomFilterFieldData & "," & gobjODBC.DBFormat(txtCustomDateTo.Item(iField).Text, TransTypeFormat.MMFormatDateTime, False)
                         End If
                     End If
 
                 Case eReportNonResizableDateType
-                    MMGetCustomFilterFieldData = gobjODBC.DBFormat(txtCustomDate(iField).CtlText, TransTypeFormat.eDateTime, False)
+                    MMGetCustomFilterFieldData = gobjODBC.DBFormat(txtCustomDate(iField).CtlText, TransTypeFormat.MMFormatDateTime, False)
                     If MMGetCustomFilterFieldData = "________" Then
                         ' Same as the date case, except that from and to are each formatted with
                         ' their own non-resizable kind.

@@ -34,7 +34,7 @@ Partial Friend Class frmReportFilter
 
 		' CI markup reports never get custom filters: tab 2 is disabled whatever the columns hold.
 		If mcReportProperties.ReportType = modReportClass.eReportType.CIMarkupReport Then
-			tabFilter.TabEnabled(2) = False
+			tabFilter.set_TabEnabled(2, False)
 			Return False
 		End If
 
@@ -46,7 +46,7 @@ Partial Friend Class frmReportFilter
 				Exit For
 			End If
 		Next
-		If (Not bCheck) Then tabFilter.TabEnabled(2) = False
+		If (Not bCheck) Then tabFilter.set_TabEnabled(2, False)
 
 		Return bCheck
 
@@ -319,7 +319,7 @@ Partial Friend Class frmReportFilter
 			.CheckBoxes = True
 			.Columns.Clear()
 			' The single column is 400 twips narrower than the list.
-			.Columns.Insert(0, "", "", VB6.TwipsToPixelsX(VB6.PixelsToTwipsX(.Width) - 400))
+			.Columns.Insert(0, "", "", CInt(VB6.TwipsToPixelsX(VB6.PixelsToTwipsX(.Width) - 400)))
 		End With
 
 		With lstTabs

@@ -48,7 +48,6 @@ Imports GalraNo.Epm.Components.Reports.Columns
     '= UNION OF ALL ERRORS
     '=========================================================================
     ' File            frmReportFilter.frm
-    Private Const mmMsgNoSort As String = "Cannot sort report on this many columns." & vbCrLf & "Please uncheck a different column before selecting this one."
     ''' <summary>
     ''' The three internal-error texts differ only in the step that failed: the temp table, a custom
     ''' filter type, or a filter data type. Pick the one that names the step that actually failed.

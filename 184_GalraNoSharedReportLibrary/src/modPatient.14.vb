@@ -8,7 +8,7 @@ Partial Module modPatient
         Dim MedicationSQL As String = String.Empty
         Dim MedicationNames As String
         Dim VisitListSQL As String
-        Dim cTab As ZALRONIXReports.ZALRONIXTab '* 07/29/2005
+        Dim cTab As ZALRONIXTab '* 07/29/2005
         Dim s As String
         cTab = gcReport.Tabs("Medication") '* 07/29/2005
         s = mobjUtility.ConvertDateToString(Today)
@@ -157,11 +157,11 @@ Partial Module modPatient
     End Function
     Public Function MedicationWhereSelectedSQL(ByVal TableName As String) As String
         Dim MedicationSQL As String = String.Empty
-        Dim pobjSQLs As ZALRONIXReports.ZALRONIXSelectedSQL
+        Dim pobjSQLs As ZALRONIXSelectedSQL
         Dim ANDSQL As Boolean
         Dim i As Short
         ANDSQL = False
-        Dim cTab As ZALRONIXReports.ZALRONIXTab '* 07/29/2005
+        Dim cTab As ZALRONIXTab '* 07/29/2005
         cTab = gcReport.Tabs("Medication") '* 07/29/2005
         If Not cTab.LogicalGroupMember Then
             i = 0
@@ -196,7 +196,7 @@ Partial Module modPatient
 
     Public Function MedicationWhereSelectedSQLObject(ByVal objSelectedSQL As ZALRONIXSelectedSQL, ByVal TableName As String, ByRef i As Short) As String
         Dim MedicationSQL As String = String.Empty
-        Dim cTab As ZALRONIXReports.ZALRONIXTab '* 07/29/2005
+        Dim cTab As ZALRONIXTab '* 07/29/2005
         cTab = gcReport.Tabs("Medication") '* 07/29/2005
         i = i + 1
         If gcTopReport.Reports.ReportType = ZALRONIXReports.GlobalReportType.Summary Or objSelectedSQL.BeforeAfterIndex > 0 Then

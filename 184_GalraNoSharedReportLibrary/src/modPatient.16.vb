@@ -452,9 +452,9 @@ PROC_ERR:
 		CreateTableSQL = vbNullString
 		InsertIntoSQL = vbNullString
 
-		If geDBType = DatabaseType.SQLServer Then
+		If geDBType = GalraNo.Data.DatabaseType.SQLServer Then
 			var_temp1 = "create table " & LabIDTmpTbl & " ( ng_labtest_key varchar(20) null )"
-		ElseIf geDBType = DatabaseType.Oracle Then
+		ElseIf geDBType = GalraNo.Data.DatabaseType.Oracle Then
 			var_temp1 = "Create GLOBAL TEMPORARY TABLE " & LabIDTmpTbl & " ( ng_labtest_key varchar2(20) null )"
 			var_temp1 = var_temp1 & " on commit preserve rows;"
 		End If
@@ -503,9 +503,9 @@ PROC_ERR:
 		CreateTableSQL = vbNullString
 		InsertIntoSQL = vbNullString
 
-		If geDBType = DatabaseType.SQLServer Then
+		If geDBType = GalraNo.Data.DatabaseType.SQLServer Then
 			var_temp1 = "create table " & AllergyIDTmpTbl & " ( allergy_id varchar(12) null, allergy_type_id int null,description varchar(100) null )"
-		ElseIf geDBType = DatabaseType.Oracle Then
+		ElseIf geDBType = GalraNo.Data.DatabaseType.Oracle Then
 			var_temp1 = "Create GLOBAL TEMPORARY TABLE " & AllergyIDTmpTbl & " ( allergy_id varchar2(12) null, allergy_type_id long null,description varchar2(100) null )"
 			var_temp1 = var_temp1 & " on commit preserve rows;"
 		End If

@@ -96,7 +96,6 @@ ErrHandler02:
                 sSQL = sSQL & " WHERE parent_report_id = '" & VB.Replace(ReportID, "'", "''") & "'"
 
                 objDataReader = New GalraNo.Data.SmartDataReader(sSQL, gcTopReport.ReportDB.DBClient)
-                Try
                     Do While objDataReader.Read
                         lCount = objDataReader.Item(0).ToString().Length
                     Loop
@@ -107,11 +106,9 @@ ErrHandler02:
 
                         GoTo ErrHandler
                     End If
-                Finally
                     If objDataReader IsNot Nothing Then
                         objDataReader.Dispose()
                     End If
-                End Try
 
                 intNewReportNumber = CType(gcTopReport.Reports.Count + 1, Short)
                 gcTopReport.Reports.AddReportToCollection(gR, intNewReportNumber)
@@ -137,21 +134,17 @@ ErrHandler02:
         sSQL = sSQL & " AND practice_id = " & gsPracticeID
 
         objRead = New GalraNo.Data.SmartDataReader(sSQL, gcTopReport.ReportDB.DBClient)
-        Try
             Do While objRead.Read
                 gcTopReport.TopReportName = objRead.Item("description").ToString()
             Loop
-        Finally
             If objRead IsNot Nothing Then
                 objRead.Dispose()
             End If
-        End Try
 
         sSQL = "          SELECT report_id FROM reports_emr "
         sSQL = sSQL & " WHERE parent_report_id = '" & VB.Replace(ReportID, "'", "''") & "'"
 
         objDataReader02 = New GalraNo.Data.SmartDataReader(sSQL, gcTopReport.ReportDB.DBClient)
-        Try
             Do While objDataReader02.Read
                 strSumReportID = objDataReader02.Item("report_id").ToString()
                 strSumReportID = mobjUtility.RemoveAllOnce(strSumReportID, "{")
@@ -172,11 +165,9 @@ ErrHandler02:
                     gRB = Nothing
                 End If
             Loop
-        Finally
             If objDataReader02 IsNot Nothing Then
                 objDataReader02.Dispose()
             End If
-        End Try
 
         If gcTopReport.Reports.Count > 0 Then
             gcReport = gcTopReport.Reports.Item(0)
@@ -308,15 +299,12 @@ ErrHandler:
         gcReport.EnterpriceID = gsEnterpriseID
         gcReport.EnterpriseLevel = gbEnterpriseLevel
         rsDataRead = New GalraNo.Data.SmartDataReader(strSQL, gcTopReport.ReportDB.DBClient)
-        Try
             Do While rsDataRead.Read
                 gsEnterpriseName = rsDataRead.Item("enterprise_name").ToString()
             Loop
-        Finally
             If rsDataRead IsNot Nothing Then
                 rsDataRead.Dispose()
             End If
-        End Try
 
 ErrHandler:
         gcReport.EnterpriseName = gsEnterpriseName
@@ -354,13 +342,10 @@ ErrHandler02:
         sSQL = sSQL & " WHERE report_id = '" & VB.Replace(sReportID, "'", "''") & "'"
         sSQL = sSQL & " AND created_by = " & CStr(glUserID)
         dReadCreator = New GalraNo.Data.SmartDataReader(sSQL, gcTopReport.ReportDB.DBClient)
-        Try
             bRet = dReadCreator.Read
-        Finally
             If dReadCreator IsNot Nothing Then
                 dReadCreator.Dispose()
             End If
-        End Try
 
         'if not the owner check whether he has rights to operate on the report
         'as a member of some group or as a single user
@@ -378,13 +363,10 @@ ErrHandler02:
             sSQL = sSQL & " and report_id = '" & VB.Replace(sReportID, "'", "''") & "'"
 
             dReadUser = New GalraNo.Data.SmartDataReader(sSQL, gcTopReport.ReportDB.DBClient)
-            Try
                 bRet = dReadUser.Read
-            Finally
                 If dReadUser IsNot Nothing Then
                     dReadUser.Dispose()
                 End If
-            End Try
 
             'check whether he has any access as part of groups
             If bRet = False Then
@@ -400,13 +382,10 @@ ErrHandler02:
                 sSQL = sSQL & " and report_id = '" & VB.Replace(sReportID, "'", "''") & "'"
                 sSQL = sSQL & " and group_id in (select group_id from user_group_xref where user_id = " & CStr(glUserID) & ")"
                 dReadGroup = New GalraNo.Data.SmartDataReader(sSQL, gcTopReport.ReportDB.DBClient)
-                Try
                     bRet = dReadGroup.Read
-                Finally
                     If dReadGroup IsNot Nothing Then
                         dReadGroup.Dispose()
                     End If
-                End Try
             End If
 
             bRet = Not bRet
@@ -446,13 +425,10 @@ ErrHandler02:
         sSQL = sSQL & " and user_id = " & gobjMisc.User
 
         dReadUser = New GalraNo.Data.SmartDataReader(sSQL, gcTopReport.ReportDB.DBClient)
-        Try
             bRet = dReadUser.Read
-        Finally
             If dReadUser IsNot Nothing Then
                 dReadUser.Dispose()
             End If
-        End Try
 
         'check whether he has any access as part of groups
         If bRet = False Then
@@ -470,13 +446,10 @@ ErrHandler02:
             sSQL = sSQL & " and rg.group_id = ugx.group_id"
 
             dReadGroup = New GalraNo.Data.SmartDataReader(sSQL, gcTopReport.ReportDB.DBClient)
-            Try
                 bRet = dReadGroup.Read
-            Finally
                 If dReadGroup IsNot Nothing Then
                     dReadGroup.Dispose()
                 End If
-            End Try
         End If
 
         If bRet = False And gobjMisc.SilentMode Then bRet = True

@@ -382,14 +382,14 @@ ERROR_Renamed:
                             End If
                         End With
                         If oCol.DataType = ZALRONIXColumn.FieldType.Date_Field Then
-                            gcTrans.FormatCol(iColNum) = TransTypeFormat.DateOnly
+                            gcTrans.FormatCol(iColNum) = TransTypeFormat.mmFormatDate
                         End If
 
                         If oCol.DataType = ZALRONIXColumn.FieldType.DateTime_Field Then
                             ' A DateTime column is shown as a full date and time only for database
                             ' type 1. For other types it uses the TimeOfDay format.
                             If geDBType = 1 Then
-                                gcTrans.FormatCol(iColNum) = TransTypeFormat.DateTime
+                                gcTrans.FormatCol(iColNum) = TransTypeFormat.MMFormatDateTime
                             Else
                                 gcTrans.FormatCol(iColNum) = TransTypeFormat.TimeOfDay
                             End If
@@ -489,12 +489,12 @@ ERROR_Renamed:
                             End If
                         End With
                         If oCol.DataType = ZALRONIXColumn.FieldType.Date_Field Then
-                            gcTrans.FormatCol(i + iCumCol) = TransTypeFormat.DateOnly
+                            gcTrans.FormatCol(i + iCumCol) = TransTypeFormat.mmFormatDate
                         End If
 
                         If oCol.DataType = ZALRONIXColumn.FieldType.DateTime_Field Then
                             If geDBType = 1 Then
-                                gcTrans.FormatCol(i + iCumCol) = TransTypeFormat.DateTime
+                                gcTrans.FormatCol(i + iCumCol) = TransTypeFormat.MMFormatDateTime
                             Else
                                 gcTrans.FormatCol(i + iCumCol) = TransTypeFormat.TimeOfDay
                             End If

@@ -250,8 +250,8 @@ Partial Module modPatient
                 End If
                 lngColumn.FilterColumn = sProblemsTmpTbl & ".onset_date"
                 lngColumn.ReportColumnName = "onset_date"
-                gcTrans.FormatCol(iTotalColumns) = TransTypeFormat.trnfmtDate
-                lngColumn.FormatCol = TransTypeFormat.trnfmtDate
+                gcTrans.FormatCol(iTotalColumns) = TransTypeFormat.mmFormatDate
+                lngColumn.FormatCol = TransTypeFormat.mmFormatDate
                 lngColumn = Nothing
 
                 iTotalColumns = iTotalColumns + 1
@@ -280,8 +280,8 @@ Partial Module modPatient
                 End If
                 lngColumn.FilterColumn = sProblemsTmpTbl & ".resolved_date"
                 lngColumn.ReportColumnName = "resolved_date"
-                gcTrans.FormatCol(iTotalColumns) = TransTypeFormat.trnfmtDate
-                lngColumn.FormatCol = TransTypeFormat.trnfmtDate
+                gcTrans.FormatCol(iTotalColumns) = TransTypeFormat.mmFormatDate
+                lngColumn.FormatCol = TransTypeFormat.mmFormatDate
                 lngColumn = Nothing
 
                 iTotalColumns = iTotalColumns + 1
@@ -366,8 +366,8 @@ Partial Module modPatient
                 End If
                 lngColumn.FilterColumn = sProblemsTmpTbl & ".create_timestamp"
                 lngColumn.ReportColumnName = "create_timestamp"
-                gcTrans.FormatCol(iTotalColumns) = TransTypeFormat.trnfmtDateTime
-                lngColumn.FormatCol = TransTypeFormat.trnfmtDateTime
+                gcTrans.FormatCol(iTotalColumns) = TransTypeFormat.MMFormatDateTime
+                lngColumn.FormatCol = TransTypeFormat.MMFormatDateTime
                 lngColumn = Nothing
 
             End If

@@ -91,8 +91,8 @@ Partial Module modPatient
                     .ReportColumnName = "service_date"
                     ' The format is stored twice, in gcTrans under the same slot index and on the
                     ' column itself. Set both together so they stay matched for this slot.
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATEONLYFORMAT
-                    .FormatCol = TransTypeFormat.DATEONLYFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.mmFormatDate
+                    .FormatCol = TransTypeFormat.mmFormatDate
                 End With
             Else
                 GoTo ExitFunction
@@ -112,8 +112,8 @@ Partial Module modPatient
                     .ReportColumnName = "date_resolved"
                     ' This is the same date-only format as the service date. The two must be
                     ' changed together if the date columns are to look alike.
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATEONLYFORMAT
-                    .FormatCol = TransTypeFormat.DATEONLYFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.mmFormatDate
+                    .FormatCol = TransTypeFormat.mmFormatDate
                 End With
             Else
                 GoTo ExitFunction
@@ -269,8 +269,8 @@ Partial Module modPatient
                     .ReportColumnName = "create_timestamp"
                     ' Unlike the date-only columns above, the create timestamp uses the
                     ' date-and-time format.
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATETIMEFORMAT
-                    .FormatCol = TransTypeFormat.DATETIMEFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.MMFormatDateTime
+                    .FormatCol = TransTypeFormat.MMFormatDateTime
                 End With
             Else
                 GoTo ExitFunction
@@ -387,8 +387,8 @@ LocalErr:
                     .ReportColumnName = "date_onset"
                     ' Onset and resolved dates drop the time part. Both gcTrans and the column are
                     ' set to the same format.
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATEONLYFORMAT
-                    .FormatCol = TransTypeFormat.DATEONLYFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.mmFormatDate
+                    .FormatCol = TransTypeFormat.mmFormatDate
                 End With
             Else
                 GoTo ExitFunction
@@ -409,8 +409,8 @@ LocalErr:
                     ' one.
                     .FilterColumn = sAllergyTmpTbl & ".date_resolved"
                     .ReportColumnName = "date_resolved"
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATEONLYFORMAT
-                    .FormatCol = TransTypeFormat.DATEONLYFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.mmFormatDate
+                    .FormatCol = TransTypeFormat.mmFormatDate
                 End With
             Else
                 GoTo ExitFunction
@@ -446,8 +446,8 @@ LocalErr:
                     .FilterColumn = sAllergyTmpTbl & ".create_timestamp"
                     .ReportColumnName = "create_timestamp"
                     ' Only the create timestamp keeps the time part in this section.
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATETIMEFORMAT
-                    .FormatCol = TransTypeFormat.DATETIMEFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.MMFormatDateTime
+                    .FormatCol = TransTypeFormat.MMFormatDateTime
                 End With
             Else
                 GoTo ExitFunction
@@ -540,8 +540,8 @@ LocalErr:
                     .ReportColumnName = "date_diagnosed"
                     ' The three dates here, diagnosed, resolved and onset, all use the date-only
                     ' format in both gcTrans and the column.
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATEONLYFORMAT
-                    .FormatCol = TransTypeFormat.DATEONLYFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.mmFormatDate
+                    .FormatCol = TransTypeFormat.mmFormatDate
                 End With
             Else
                 GoTo ExitFunction
@@ -559,8 +559,8 @@ LocalErr:
                     End If
                     .FilterColumn = sDiagnosisTmpTbl & ".date_resolved"
                     .ReportColumnName = "date_resolved"
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATEONLYFORMAT
-                    .FormatCol = TransTypeFormat.DATEONLYFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.mmFormatDate
+                    .FormatCol = TransTypeFormat.mmFormatDate
                 End With
             Else
                 GoTo ExitFunction
@@ -580,8 +580,8 @@ LocalErr:
                     ' section.
                     .FilterColumn = sDiagnosisTmpTbl & ".date_onset_sympt"
                     .ReportColumnName = "date_onset_sympt"
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATEONLYFORMAT
-                    .FormatCol = TransTypeFormat.DATEONLYFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.mmFormatDate
+                    .FormatCol = TransTypeFormat.mmFormatDate
                 End With
             Else
                 GoTo ExitFunction
@@ -671,8 +671,8 @@ LocalErr:
                     .ReportColumnName = "create_timestamp"
                     ' The create timestamp keeps its time part, as it does in the other two
                     ' sections.
-                    gcTrans.FormatCol(iColumn) = TransTypeFormat.DATETIMEFORMAT
-                    .FormatCol = TransTypeFormat.DATETIMEFORMAT
+                    gcTrans.FormatCol(iColumn) = TransTypeFormat.MMFormatDateTime
+                    .FormatCol = TransTypeFormat.MMFormatDateTime
                 End With
             Else
                 GoTo ExitFunction

@@ -80,8 +80,8 @@ Partial Module modPatient
         cColumn.ReportColumnName = "coll_date_time"
         ' The date format is set both in gcTrans by slot number and on the column itself. Both
         ' must use this same iColCtr, or the format lands on another column.
-        gcTrans.FormatCol(iColCtr) = TransTypeFormat.FullDateTime
-        cColumn.FormatCol = TransTypeFormat.FullDateTime
+        gcTrans.FormatCol(iColCtr) = TransTypeFormat.MMFormatDateTime
+        cColumn.FormatCol = TransTypeFormat.MMFormatDateTime
         cColumn = Nothing
 
         iColCtr = iColCtr + 1
@@ -199,8 +199,8 @@ Partial Module modPatient
             End If
             cColumn.FilterColumn = sLabTmpTbl & ".obs_date_time"
             cColumn.ReportColumnName = "obs_date_time"
-            gcTrans.FormatCol(iColCtr) = TransTypeFormat.FullDateTime
-            cColumn.FormatCol = TransTypeFormat.FullDateTime
+            gcTrans.FormatCol(iColCtr) = TransTypeFormat.MMFormatDateTime
+            cColumn.FormatCol = TransTypeFormat.MMFormatDateTime
             cColumn = Nothing
         End If
 

@@ -191,38 +191,38 @@ Err_:
                         ' The other SQL Server operators compare the raw column instead. Every
                         ' Oracle branch uses to_char with 'yyyymmdd'. For any other DBMS no
                         ' operator is added.
-                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.SQL_SERVER Then
+                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ngSqlServer Then
                             sWhere = sWhere & " convert(varchar,isnull(" & sColumn & ",''),112) = "
                         ElseIf gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ORACLE Then
                             sWhere = sWhere & "isnull(to_char(" & sColumn & ",'yyyymmdd'),'') = "
                         End If
                     Case Epm.Components.Reports.Columns.MITAREXReportColumns.FILTER_EXPS.DoesNotEqual
-                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.SQL_SERVER Then
+                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ngSqlServer Then
                             sWhere = sWhere & "isnull(" & sColumn & ",'') <> "
                         ElseIf gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ORACLE Then
                             sWhere = sWhere & "isnull(to_char(" & sColumn & ",'yyyymmdd'),'') <> "
                         End If
                     Case Epm.Components.Reports.Columns.MITAREXReportColumns.FILTER_EXPS.GreaterThan
-                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.SQL_SERVER Then
+                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ngSqlServer Then
                             sWhere = sWhere & "isnull(" & sColumn & ",'') > "
                         ElseIf gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ORACLE Then
                             sWhere = sWhere & "isnull(to_char(" & sColumn & ",'yyyymmdd'),'') > "
                         End If
                     Case Epm.Components.Reports.Columns.MITAREXReportColumns.FILTER_EXPS.LessThan
-                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.SQL_SERVER Then
+                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ngSqlServer Then
                             sWhere = sWhere & "isnull(" & sColumn & ",'') < "
                         ElseIf gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ORACLE Then
                             sWhere = sWhere & "isnull(to_char(" & sColumn & ",'yyyymmdd'),'') < "
                         End If
 
                     Case Epm.Components.Reports.Columns.MITAREXReportColumns.FILTER_EXPS.Ge
-                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.SQL_SERVER Then
+                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ngSqlServer Then
                             sWhere = sWhere & " convert(varchar,isnull(" & sColumn & ",''),112) >= "
                         ElseIf gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ORACLE Then
                             sWhere = sWhere & "isnull(to_char(" & sColumn & ",'yyyymmdd'),'') >= "
                         End If
                     Case Epm.Components.Reports.Columns.MITAREXReportColumns.FILTER_EXPS.Le
-                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.SQL_SERVER Then
+                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ngSqlServer Then
                             sWhere = sWhere & " convert(varchar,isnull(" & sColumn & ",''),112) <= "
                         ElseIf gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ORACLE Then
                             sWhere = sWhere & "isnull(to_char(" & sColumn & ",'yyyymmdd'),'') <= "
@@ -234,7 +234,7 @@ Err_:
                         ' stamped at any time on the last day are kept. A second date D becomes <=
                         ' 'D 23:59:59.999'. Oracle compares yyyymmdd strings, which already covers
                         ' the whole last day.
-                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.SQL_SERVER Then
+                        If gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ngSqlServer Then
                             'TTP # 46310
                             sWhere = sWhere & "(isnull(" & sColumn & ",'') >= '" & sFirstDate & "' AND isnull(" & sColumn & ",'') <= '" & sSecondDate & " 23:59:59.999')"
                         ElseIf gobjODBC.DBMS = Epm.Components.Odbc.DBMSList.ORACLE Then

@@ -263,6 +263,15 @@ Module modSupport
     Public Enum ValueDataType
         MinMaxDate = 1
         MinMaxNumeric = 2
+        ' The data types the custom filter rows are laid out by: the codes of
+        ' ZALRONIXColumn.FieldType (and MITAREXReportColumns.DataType) for the same kinds.
+        NoDataType = 0
+        IntType = 3
+        BoolType = 4
+        MoneyType = 5
+        CharType = 6
+        DecimalType = 7
+        DateTime = 9
     End Enum
     ''' <summary>
     ''' This must be assigned before UpdateMisc runs.

@@ -340,6 +340,40 @@ Public Enum PermPosOperation
     ' Asked before a changed note is closed unsaved (235 SystemForms notes); without it changes
     ' are dropped on close.
     ngChartSaveChangesPrompt = 987
+    ' Another version's names (229 ReportsFilter).
+    MemorizeReports = ngMemorizedReportsSecure
+    SystemReport = ngMemorizedSystemLevelReportsSecure
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    CanViewEligibilityRefferal = 9801
+    EligibilityInquiry = 9802
+    AllowAddData = 9803
+    AllowDeleteData = 9804
+    InsuranceEligibilityBenefitAddPerm = 9805
+    InsuranceEligibilityBenefitViewPerm = 9806
+    ' Another version's name (184 ReportLibrary): memorizing a report.
+    RPTMEM = ngMemorizedReportsSecure
+    ' Person lookup (094): names its screens use.
+    addpat2include = 9401
+    btnShowEligHist = 9402
+    btnShowEligibility = 9403
+    Contacts_Modify = 9404
+    mmApptAdd = 9405
+    Modify = 9406
+    mpoSearchResultsEmergrent = 9407
+    ngAccess = 9408
+    ngCHOPatientPortalImportOnlineForm = 9409
+    ngCHOPatientPortalRevokeOnlineForm = 9410
+    ngCHOPatientPortalSendOnlineForm = 9411
+    ngSecLookup = 9412
+    OverrideDuplicatePatient = 9413
+    PA_VIEW_PERSON_LOG = 9414
+    PatientLookUpClearRoom = 9415
+    ReadPatientListView = 9416
+    SA_MBamBAMREOP = 9417
+    SA_PA_PROMOTE_DEMOTE = 9418
+    ViewOnlineFormMessages = 9419
+    ViewPatientOnlineFormAnalysis = 9420
+    ViewPatientOnlineFormMessages = 9421
 End Enum
 
 ''' <summary>
@@ -671,4 +705,21 @@ Public Enum PermPosModule
     ' Other versions' names (113 BusinessModel): the balance control and charge entry modules.
     ModuleBalanceControl = ngBalanceControlSecure
     Charges = ngChargeEntrySecure
+    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
+    omConfidentialWarning = 9801
+    ' Person lookup (094): names its screens use.
+    AccountManagement = 9401
+    Appointments = 9402
+    modPatRegApplicationMaint = 9403
+    mpmSearchResultsEmergrent = 9404
+    ngePersByGPI = 9405
+    ngiPPMEmp = 9406
+    ngModPatient = 9407
+    ngUDSDemoData = 9408
+    PA_PN2_PERSON = 9409
+    PA_PN3_PERSON_PRIVACY = 9410
+    PatientsProviders = 9411
+    PersonDemographics = 9412
+    PositionEmployer = 9413
+    subPM = 9414
 End Enum

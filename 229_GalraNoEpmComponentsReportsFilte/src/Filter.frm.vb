@@ -14,7 +14,7 @@ Imports GalraNo.Epm.Components.UI
 Imports GalraNo.Epm.Components.Reports.TempTables
 
 Partial Friend Class frmReportFilter
-    Inherits Base.TALBETRABaseForm
+    Inherits Base.NGEPMBaseForm
     Private Sub cmdPromote_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPromote.ClickEvent
         Dim iPromoteOption, iListIndex As Short
         ' The control-array index picks the move: index 0 moves up one place, any other index
@@ -471,7 +471,7 @@ Partial Friend Class frmReportFilter
         Next iTabIndex
 
         ' sort dependents in alphabetical order
-        lstTabs.SortDependents(0)
+        lstTabs.SortDependents(0, 0, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending)
         'highlight first tab
         lstTabs.ListIndex = (lstTabs.SearchList(0, 0, "Columns", Nothing))
     End Sub
@@ -496,7 +496,6 @@ Partial Friend Class frmReportFilter
         System.Windows.Forms.Application.DoEvents()
         lstTabs.Focus()
     End Sub
-    Private WithEvents mtmrLstClick As System.Windows.Forms.Timer
 
     Private Sub frmReportFilter_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         'As this form is shown in a report preview window, cursor for the
@@ -558,7 +557,7 @@ Partial Friend Class frmReportFilter
         End If
 
         System.Windows.Forms.Application.DoEvents()
-        mcPlaybook.MMStatusMsg()
+        mcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady)
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub

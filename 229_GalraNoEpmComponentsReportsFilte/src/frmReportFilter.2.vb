@@ -18,20 +18,6 @@ Imports GalraNo.Epm.Components.UI
 Partial Friend Class frmReportFilter
     Inherits NGEPMBaseForm
 
-    Private pCheck As New Bitmap(1, 1)
-    Private pHide As New Bitmap(1, 1)
-
-    'Object Variable for reports.
-    'Added - 8/22/05
-    Private mcReportMisc As New GalraNo.Epm.Components.Reports.Misc.MITAREXReportMisc(mcMisc, mcODBC, mcODBCRS, mcPlaybook, mcEventSettings, mcSecurity)
-    ''' <summary>
-    ''' Field initializers run before the constructor body, so these report helpers already exist
-    ''' when InitializeComponent creates controls that could raise events using them.
-    ''' </summary>
-    Private mcReportFunctions As New GalraNo.Epm.Components.Reports.Functions.MITAREXReportFunctions
-    Private mcHeader As New GalraNo.Epm.Components.Reports.Header.MITAREXReportHeader
-    Private mcFooter As New GalraNo.Epm.Components.Reports.Footer.MITAREXReportFooter
-
     'Added - WW-1849 - To determine if it is report snapshot screen while selecting the control in filter screen.
     'If we check [In_Reports] table then we always get either report screen or snapshot screen.
     Public mbIsReportSnapshot As Boolean = False
@@ -46,8 +32,6 @@ Partial Friend Class frmReportFilter
     'Added 3/31/2014
     'TFS 31571
     Private prefLocDisplayMsg As Boolean = False
-
-    Private mtmrLstClick As New Timer
 
     ''' <summary>
     ''' DebuggerNonUserCode makes the debugger step over this constructor and the Dispose override.

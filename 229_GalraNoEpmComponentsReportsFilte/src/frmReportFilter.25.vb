@@ -188,7 +188,7 @@ Partial Friend Class frmReportFilter
         ' Report type 8 always disables the custom tab and returns False.
         If mcReportProperties.ReportType = 8 Then
 
-            tabFilter.TabEnabled(2) = False
+            tabFilter.set_TabEnabled(2, False)
         Else
             With tabFilter
                 ' Scans columns 1 to miColumns; one column with a FilterType other than 1 is
@@ -202,7 +202,7 @@ Partial Friend Class frmReportFilter
                 Next iIndex
 
                 If bFolderFiltersExist = False Then
-                    .TabEnabled(2) = False
+                    .set_TabEnabled(2, False)
                 End If
 
             End With

@@ -28,22 +28,22 @@ Partial Friend Class frmReportFilter
         Dim iTab As Short
 
         With mcMisc
-            .SetupCommandButton(cmdOK, "")
-            .SetupCommandButton(cmdCancel, "")
-            .SetupCommandButton(cmdPromote(0), "UP")
-            .SetupCommandButton(cmdPromote(1), "UPALL")
-            .SetupCommandButton(cmdDemote(0), "DOWN")
-            .SetupCommandButton(cmdDemote(1), "DOWNALL")
-            .SetupCommandButton(cmdPromoteCols, "UP")
-            .SetupCommandButton(cmdPromoteColsTop, "UPALL")
-            .SetupCommandButton(cmdDemoteCols, "DOWN")
-            .SetupCommandButton(cmdDemoteColsBottom, "DOWNALL")
-            .SetupCommandButton(cmdOptions, "REPORTOPTIONS")
-            .SetupCommandButton(cmdSave, "")
-            .SetupCommandButton(cmdHeader, "")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdOK, "")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdCancel, "")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdPromote(0), "UP")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdPromote(1), "UPALL")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdDemote(0), "DOWN")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdDemote(1), "DOWNALL")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdPromoteCols, "UP")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdPromoteColsTop, "UPALL")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdDemoteCols, "DOWN")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdDemoteColsBottom, "DOWNALL")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdOptions, "REPORTOPTIONS")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdSave, "")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdHeader, "")
 
-            .SetupImage(pCheck, "CHECK")
-            .SetupImage(pHide, "LISTHIDDEN")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(pCheck, "CHECK")
+            GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(pHide, "LISTHIDDEN")
         End With
 
         ' Money filters accept negative amounts down to -999999.

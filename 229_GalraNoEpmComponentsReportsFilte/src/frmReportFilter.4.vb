@@ -29,7 +29,7 @@ Partial Friend Class frmReportFilter
     Private msTempTable2 As String
     Private msTempTable3 As String
 
-    Private mtmrLstClick As New Timer
+    Private WithEvents mtmrLstClick As New Timer
 
     Private pCheck As New System.Drawing.Bitmap(1, 1)
     Private pHide As New System.Drawing.Bitmap(1, 1)
@@ -104,7 +104,7 @@ Partial Friend Class frmReportFilter
         cmdDemote = New MITAREXFpBtnArray()
         cmdDrill = New MITAREXFpBtnArray()
         cmdPromote = New MITAREXFpBtnArray()
-        lstTempTable = New MITAREXListBoxArray()
+        lstTempTable = New GalraNo.Epm.Components.ListBox.MITAREXListBoxArray()
         txtCustomBool = New MITAREXMaskedTextBoxExArray()
         txtCustomChar = New MITAREXMaskedTextBoxExArray()
         txtCustomDate = New MITAREXDateComboArray()

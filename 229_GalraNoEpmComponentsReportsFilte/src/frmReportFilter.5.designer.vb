@@ -187,7 +187,7 @@ Partial Class frmReportFilter
     Me.lblTotalCaption = New System.Windows.Forms.Label()
     Me.lblTotals = New System.Windows.Forms.Label()
     Me._vseTab_5 = New GalraNo.Epm.Components.UI.MITAREXTabPage()
-    Me.PrefLocationsFilterHelp = New GalraNo.Epm.Components.UI.NGEPMHelp()
+    Me.PrefLocationsFilterHelp = New GalraNo.Epm.Components.UI.TALBETRAHelp()
     Me._lstTempTable_0 = New GalraNo.Epm.Components.ListBox.MITAREXListBox()
     Me._chkNotExist_0 = New System.Windows.Forms.CheckBox()
     Me._chkTempTable_0 = New System.Windows.Forms.CheckBox()

@@ -357,7 +357,7 @@ Partial Friend Class frmReportFilter
             ' Rows are indexed from 0 to ListCount - 1.
             For i = 0 To .ListCount - 1
                 ' Only an exact "Y" counts. "y" or "Y " is not treated as hidden.
-                If .get_CellText(i, 1) = "Y" Then .set_CellPicture(i, 1, Nothing, pHide)
+                If .CellText(i, 1) = "Y" Then .CellPicture(i, 1, Nothing) = pHide
             Next i
         End With
     End Sub

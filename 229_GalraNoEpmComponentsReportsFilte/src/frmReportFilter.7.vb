@@ -51,7 +51,7 @@ Partial Friend Class frmReportFilter
                 ' case that adds national_provider_id as a sixth column.
                 rsTemp.Where = "Where " & sName & ".provider_id = PM.provider_id AND " & sName & ".other_tab_ind <> 'Y'"
                 rsTemp.OrderBy = "order by PM.last_name"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
 				Call MMCheckListForHiddenEntries(cListBox)
@@ -63,7 +63,7 @@ Partial Friend Class frmReportFilter
                 ' Only providers flagged as referring are listed.
                 rsTemp.Where = "Where " & sName & ".provider_id = PM.provider_id and provider_type_referring_ind = 'Y'"
                 rsTemp.OrderBy = "order by PM.last_name"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
 				Call MMCheckListForHiddenEntries(cListBox)
@@ -76,7 +76,7 @@ Partial Friend Class frmReportFilter
                 ' provider_mstr row is listed.
                 rsTemp.Where = "Where " & sName & ".provider_id = PM.provider_id "
                 rsTemp.OrderBy = "order by PM.last_name"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -101,7 +101,7 @@ Partial Friend Class frmReportFilter
                         .Where = .Where & " AND " & "ppm.specialty_code IN (select parm_value from ac_audit_lib_detail where ac_audit_lib_id = '" & gcODBC.GetPracticePref(PreferenceKeyID.PrefPQRSSpecialtyLibraryID, False) & "')"
                     End If
                     .OrderBy = "order by pm.last_name"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -117,7 +117,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".mrkt_plan, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".mrkt_plan = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -131,7 +131,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".provider_subgrouping1, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".provider_subgrouping1 = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -145,7 +145,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".provider_subgrouping2, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".provider_subgrouping2 = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -159,7 +159,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".payer_subgrouping1, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".payer_subgrouping1 = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -173,7 +173,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".payer_subgrouping2, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".payer_subgrouping2 = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -201,7 +201,7 @@ Partial Friend Class frmReportFilter
                 ' Sorting is by position because the third column is ml.mstr_list_item_desc in one
                 ' half and self_pay_description in the other. No single column name covers both.
                 rsTemp.OrderBy = "order by 3"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -212,7 +212,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".practice_id, pm.delete_ind, pm.practice_name"
                 rsTemp.Where = "Where " & sName & ".practice_id = pm.practice_id "
                 rsTemp.OrderBy = "order by pm.practice_name"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -224,7 +224,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".pat_type_id, delete_ind, " & "ml.mstr_list_item_desc"
                 rsTemp.Where = "Where " & sName & ".pat_type_id = " & "mstr_list_item_id "
                 rsTemp.OrderBy = "order by ml.mstr_list_item_desc"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -235,7 +235,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".tran_code_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".tran_code_id = tcm.tran_code_id "
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -258,7 +258,7 @@ Partial Friend Class frmReportFilter
                     ' preferred rows at seq 1 and 2 come first, then the remaining locations from
                     ' A to Z.
                     .OrderBy = "order by seq_nbr, location_name"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -272,7 +272,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".location_subgrouping1, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".location_subgrouping1 = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -286,7 +286,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".location_subgrouping2, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".location_subgrouping2 = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -300,7 +300,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".reason_code_subgrouping1_id, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".reason_code_subgrouping1_id = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -314,7 +314,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".reason_code_subgrouping2_id, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".reason_code_subgrouping2_id = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -327,8 +327,8 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".payer_id, delete_ind, payer_name, address_line_1,address_line_2,city,state,zip,country_id"
                 rsTemp.Where = "Where " & sName & ".payer_id = pm.payer_id AND " & sName & ".other_tab_ind <> 'Y' "
                 rsTemp.OrderBy = "order by payer_name"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
-                rsTemp.FormatCol(4, TransTypeFormat.Payer)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
+                rsTemp.FormatCol(4) = TransTypeFormat.Payer
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -341,8 +341,8 @@ Partial Friend Class frmReportFilter
                 ' test, so rows are listed whatever their other_tab_ind.
                 rsTemp.Where = "Where " & sName & ".payer_id = pm.payer_id "
                 rsTemp.OrderBy = "order by payer_name"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
-                rsTemp.FormatCol(4, TransTypeFormat.Payer)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
+                rsTemp.FormatCol(4) = TransTypeFormat.Payer
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -357,7 +357,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".library_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".library_id = lm.library_id and lm.library_type = 'SI' "
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -368,7 +368,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".library_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".library_id = lm.library_id and lm.library_type = 'PT' "
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -379,7 +379,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".library_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".library_id = lm.library_id and lm.library_type = 'CE' "
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -390,7 +390,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".library_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".library_id = lm.library_id and lm.library_type = 'SU' "
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -401,7 +401,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".library_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".library_id = lm.library_id and lm.library_type = 'RP' "
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -413,7 +413,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".library_id, delete_ind, description"
                     .Where = "WHERE " & sName & ".library_id = lm.library_id and lm.library_type = 'CP' "
                     .OrderBy = "ORDER BY description"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -440,7 +440,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".library_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".library_id = lm.library_id and lm.library_type = 'DG'"
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -451,7 +451,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".library_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".library_id = lm.library_id and lm.library_type = 'RC'"
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -462,7 +462,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".library_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".library_id = lm.library_id and lm.library_type = 'PS'"
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -473,7 +473,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".library_id, delete_ind, description"
                 rsTemp.Where = "WHERE " & sName & ".library_id = lm.library_id and lm.library_type = 'TS'"
                 rsTemp.OrderBy = "ORDER BY description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -484,7 +484,7 @@ Partial Friend Class frmReportFilter
                 rsTemp.Columns = sName & ".contract_id, delete_ind, description"
                 rsTemp.Where = "Where " & sName & ".contract_id = cm.contract_id "
                 rsTemp.OrderBy = "order by description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -528,7 +528,7 @@ Partial Friend Class frmReportFilter
                 ' cases that list last, first and middle name.
                 rsTemp.Columns = "primary_phys_name as pcp, delete_ind, primary_phys_name, '', ''"
                 rsTemp.OrderBy = "order by primary_phys_name"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -550,7 +550,7 @@ Partial Friend Class frmReportFilter
                     rsTemp.Where = "Where " & sName & ".recall_plan_id = pr.recall_plan_id  and pr.practice_id = p.practice_id"
                 End If
                 rsTemp.OrderBy = "order by pr.description"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -581,7 +581,7 @@ Partial Friend Class frmReportFilter
                     ' The formatted column sits one position later than in the other cases because
                     ' library_id is inserted as the second column. If the column list changes,
                     ' this index must move with it.
-                    .FormatCol(3, TransTypeFormat.Name)
+                    .FormatCol(3) = TransTypeFormat.Name
                 End With
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
@@ -595,7 +595,7 @@ Partial Friend Class frmReportFilter
                     ' Same as type 45 except that reason_code_type is 'T' instead of 'D'.
                     .Where = "WHERE " & sName & ".reason_code_id = rcm.reason_code_id and " & sName & ".library_id = rcm.library_id and rcm.reason_code_type = 'T' and l.library_type = 'RC' and l.library_id = rcm.library_id AND " & sName & ".other_tab_ind <> 'Y'"
                     .OrderBy = "Order by rcm.description"
-                    .FormatCol(3, TransTypeFormat.Name)
+                    .FormatCol(3) = TransTypeFormat.Name
                 End With
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
@@ -608,7 +608,7 @@ Partial Friend Class frmReportFilter
                 ' pat_hin is joined to person.person_id.
                 rsTemp.Where = "Where " & sName & ".pat_hin = per.person_id "
                 rsTemp.OrderBy = "order by last_name, first_name, middle_name"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -620,7 +620,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".patient_status_id, psm.delete_ind, psm.description"
                     .Where = "WHERE " & sName & ".patient_status_id = psm.patient_status_id"
                     .OrderBy = "ORDER BY psm.description"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
@@ -929,7 +929,7 @@ Partial Friend Class frmReportFilter
                 ' mcMisc.PracticeID are listed.
                 rsTemp.Where = "Where " & sName & ".provider_id = PM.provider_id and PM.provider_id = PPM.provider_id and PPM.practice_id = '" & mcMisc.PracticeID & "' "
                 rsTemp.OrderBy = "order by PM.last_name"
-                rsTemp.FormatCol(2, TransTypeFormat.Name)
+                rsTemp.FormatCol(2) = TransTypeFormat.Name
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
                 vResult = mcMisc.Process(iReturn)
                 Call MMCheckListForHiddenEntries(cListBox)
@@ -1119,7 +1119,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".task_subgrouping1_id, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".task_subgrouping1_id = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)
@@ -1132,7 +1132,7 @@ Partial Friend Class frmReportFilter
                     .Columns = sName & ".task_subgrouping2_id, delete_ind, " & "ml.mstr_list_item_desc"
                     .Where = "WHERE " & sName & ".task_subgrouping2_id = " & "ml.mstr_list_item_id"
                     .OrderBy = "ORDER BY ml.mstr_list_item_desc"
-                    .FormatCol(2, TransTypeFormat.Name)
+                    .FormatCol(2) = TransTypeFormat.Name
                 End With
 
                 iReturn = mcODBC.DBTransMulti(cListBox, rsTemp, nCol, nRecCnt)

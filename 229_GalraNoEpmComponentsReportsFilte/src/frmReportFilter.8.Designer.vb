@@ -351,7 +351,7 @@ Partial Friend Class frmReportFilter
         Me.PrefLocationsFilterHelp.HelpText = "Please note that only data from the user's preferred locations will display in th" & _
             "e report despite what values are selected in the locations filter."
         Me.PrefLocationsFilterHelp.Location = New System.Drawing.Point(32, 270)
-        Me.PrefLocationsFilterHelp.Mode = GalraNo.Epm.Components.UI.Help.eMode.Neutral
+        Me.PrefLocationsFilterHelp.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.HelpMode.ngTitleDisabled
         Me.PrefLocationsFilterHelp.Name = "PrefLocationsFilterHelp"
         Me.PrefLocationsFilterHelp.Size = New System.Drawing.Size(456, 44)
         Me.PrefLocationsFilterHelp.TabIndex = 134

@@ -36,11 +36,11 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     ' The rendering and referring physician branches share one six-column
                     ' layout: hidden column 0, the picture column sized by
-                    ' mmGrouchoPictureWidth, then last, first and middle name and NPI. Rows
+                    ' mcMisc.mmGrouchoPictureWidth, then last, first and middle name and NPI. Rows
                     ' loaded for either filter must follow that order.
                     .Columns = 6
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 120
                     .ColumnWidth(3) = 120
                     .ColumnWidth(4) = 47
@@ -57,7 +57,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 6
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 120
                     .ColumnWidth(3) = 120
                     .ColumnWidth(4) = 47
@@ -76,7 +76,7 @@ Partial Friend Class frmReportFilter
                     ' and use five columns. Middle name is the last column and gets width 7.
                     .Columns = 5
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 120
                     .ColumnWidth(3) = 120
                     .ColumnWidth(4) = 7
@@ -94,7 +94,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 5
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 120
                     .ColumnWidth(3) = 120
                     .ColumnWidth(4) = 7
@@ -108,12 +108,12 @@ Partial Friend Class frmReportFilter
                 ' This caption comes from a practice preference, while the subgroup captions
                 ' below read enterprise preferences. When the preference is Nothing, the fixed
                 ' text is used instead.
-                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(GetPracticePref(PreferenceKeyID.MidLevelPhysRelationshipLabelPref, False) = Nothing, "Mid-Level Phys", GetPracticePref(PreferenceKeyID.MidLevelPhysRelationshipLabelPref, False)))
+                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(mcODBC.GetPracticePref(PreferenceKeyID.MidLevelPhysRelationshipLabelPref, False) = Nothing, "Mid-Level Phys", mcODBC.GetPracticePref(PreferenceKeyID.MidLevelPhysRelationshipLabelPref, False)))
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 5
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 120
                     .ColumnWidth(3) = 120
                     .ColumnWidth(4) = 7
@@ -129,7 +129,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 67
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Marketing Plan Type"
@@ -140,27 +140,27 @@ Partial Friend Class frmReportFilter
                 ' column heading. A new default text has to be changed in both expressions, or
                 ' the tab and the heading will disagree. IIf evaluates both of its arguments,
                 ' so each expression reads the preference twice whichever branch is chosen.
-                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping1RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping1RelationshipLabelPref, False)), "Provider SubGrp 1"))
+                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping1RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping1RelationshipLabelPref, False)), "Provider SubGrp 1"))
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping1RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping1RelationshipLabelPref, False)), "Provider SubGrp 1")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping1RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping1RelationshipLabelPref, False)), "Provider SubGrp 1")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
             Case epmFilterTypes.ProvSubgrp2
-                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping2RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping2RelationshipLabelPref, False)), "Provider SubGrp 2"))
+                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping2RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping2RelationshipLabelPref, False)), "Provider SubGrp 2"))
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping2RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping2RelationshipLabelPref, False)), "Provider SubGrp 2")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping2RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ProviderSubgrouping2RelationshipLabelPref, False)), "Provider SubGrp 2")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
 
@@ -212,7 +212,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Financial Class"
@@ -224,13 +224,13 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Financial Class"
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
-            ' This branch sizes column 1 with mmGrouchoPictureWidth, like the other
+            ' This branch sizes column 1 with mcMisc.mmGrouchoPictureWidth, like the other
             ' picture-column layouts, but it assigns no text to column 1.
             Case epmFilterTypes.PracticeFilter
                 tabFilter.TabPages.Item(4 + iTable).Text = "Practices"
@@ -238,7 +238,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(2) = "Practice"
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
@@ -249,7 +249,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Patient Type"
@@ -261,7 +261,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Transaction Code"
@@ -273,7 +273,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Transaction Type"
@@ -285,7 +285,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Transaction Type"
@@ -297,7 +297,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Transaction Type"
@@ -308,13 +308,13 @@ Partial Friend Class frmReportFilter
 
                 'If LimitEPMReportLocations then any EPM report should have this text
                 'except for Task Approval and Task Details report because they have Filter for Task Subgrouping for locations
-                If gcSecurity.LimitEPMReportLocations And Not (ReportOrigName = "Task Approval" Or ReportOrigName = "Task Details") Then
+                If gcSecurity.LimitEPMReportLocations And Not (mcReportProperties.ReportOrigName = "Task Approval" Or mcReportProperties.ReportOrigName = "Task Details") Then
                     ' The note is added to the same tab page as the locations list, so it
                     ' shows only on this filter's tab. Mode, HelpText and Visible are all
                     ' assigned before Go is called.
                     With tabFilter.TabPages.Item(4 + iTable)
                         .Controls.Add(PrefLocationsFilterHelp)
-                        Me.PrefLocationsFilterHelp.Mode = MITAREXHelpText.EnumMode.StaticWithBullets
+                        Me.PrefLocationsFilterHelp.Mode = TALBETRAHelp.HelpMode.ngTitleDisabled
                         Me.PrefLocationsFilterHelp.HelpText = "Please note that only data from the user's preferred locations will display in the report despite what values are selected in the locations filter."
                         Me.PrefLocationsFilterHelp.Visible = True
                         Me.PrefLocationsFilterHelp.Go()
@@ -325,7 +325,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 5
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 333
                     ' Column 3 has zero width and no heading, so Preferred appears directly
                     ' after Location. Rows must still fill column 3 to keep Preferred at index
@@ -341,75 +341,75 @@ Partial Friend Class frmReportFilter
                 ' Unlike the provider and task subgroup branches, this has no CStr. The Object
                 ' returned by IIf is converted to String implicitly when it is assigned to
                 ' Text.
-                tabFilter.TabPages.Item(4 + iTable).Text = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping1RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping1RelationshipLabelPref, False)), "Location SubGrp 1")
+                tabFilter.TabPages.Item(4 + iTable).Text = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping1RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping1RelationshipLabelPref, False)), "Location SubGrp 1")
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping1RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping1RelationshipLabelPref, False)), "Location SubGrp 1")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping1RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping1RelationshipLabelPref, False)), "Location SubGrp 1")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
             Case epmFilterTypes.LocSubgrp2
-                tabFilter.TabPages.Item(4 + iTable).Text = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping2RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping2RelationshipLabelPref, False)), "Location SubGrp 2")
+                tabFilter.TabPages.Item(4 + iTable).Text = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping2RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping2RelationshipLabelPref, False)), "Location SubGrp 2")
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping2RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping2RelationshipLabelPref, False)), "Location SubGrp 2")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping2RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.LocationSubgrouping2RelationshipLabelPref, False)), "Location SubGrp 2")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
             Case epmFilterTypes.RcSubgrp1
-                tabFilter.TabPages.Item(4 + iTable).Text = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp1RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp1RelationshipLabelPref, False)), "Reason Code SubGrp 1")
+                tabFilter.TabPages.Item(4 + iTable).Text = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp1RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp1RelationshipLabelPref, False)), "Reason Code SubGrp 1")
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp1RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp1RelationshipLabelPref, False)), "Reason Code SubGrp 1")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp1RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp1RelationshipLabelPref, False)), "Reason Code SubGrp 1")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
             Case epmFilterTypes.RcSubgrp2
-                tabFilter.TabPages.Item(4 + iTable).Text = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp2RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp2RelationshipLabelPref, False)), "Reason Code SubGrp 2")
+                tabFilter.TabPages.Item(4 + iTable).Text = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp2RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp2RelationshipLabelPref, False)), "Reason Code SubGrp 2")
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp2RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp2RelationshipLabelPref, False)), "Reason Code SubGrp 2")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp2RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ReasonCodeSubGrp2RelationshipLabelPref, False)), "Reason Code SubGrp 2")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
             Case epmFilterTypes.PrimPayers2Subgrp1
-                tabFilter.TabPages.Item(4 + iTable).Text = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp1RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp1RelationshipLabelPref, False)), "Payer SubGrp 1")
+                tabFilter.TabPages.Item(4 + iTable).Text = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp1RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp1RelationshipLabelPref, False)), "Payer SubGrp 1")
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp1RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp1RelationshipLabelPref, False)), "Payer SubGrp 1")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp1RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp1RelationshipLabelPref, False)), "Payer SubGrp 1")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
             Case epmFilterTypes.PrimPayers2Subgrp2
-                tabFilter.TabPages.Item(4 + iTable).Text = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp2RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp2RelationshipLabelPref, False)), "Payer SubGrp 2")
+                tabFilter.TabPages.Item(4 + iTable).Text = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp2RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp2RelationshipLabelPref, False)), "Payer SubGrp 2")
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp2RelationshipLabelPref, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp2RelationshipLabelPref, False)), "Payer SubGrp 2")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp2RelationshipLabelPref, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PrimaryPayer2SubGrp2RelationshipLabelPref, False)), "Payer SubGrp 2")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
 
@@ -422,7 +422,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 4
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 167
                     .ColumnWidth(3) = 7
                     .ColumnText(1) = Nothing
@@ -436,7 +436,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 4
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 167
                     .ColumnWidth(3) = 7
                     .ColumnText(1) = Nothing
@@ -450,7 +450,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 4
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 167
                     .ColumnWidth(3) = 7
                     .ColumnText(1) = Nothing
@@ -464,7 +464,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 4
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 167
                     .ColumnWidth(3) = 7
                     .ColumnText(1) = Nothing
@@ -478,7 +478,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 4
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 167
                     .ColumnWidth(3) = 7
                     .ColumnText(1) = Nothing
@@ -492,7 +492,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 4
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 167
                     .ColumnWidth(3) = 7
                     .ColumnText(1) = Nothing
@@ -515,7 +515,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Library Name"
@@ -538,7 +538,7 @@ Partial Friend Class frmReportFilter
                     .Columns = 6
                     .ColumnWidth(0) = 0
                     .ColumnWidth(1) = 0
-                    .ColumnWidth(2) = mmGrouchoPictureWidth
+                    .ColumnWidth(2) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(3) = 80
                     .ColumnWidth(4) = 160
                     .ColumnWidth(5) = 7
@@ -560,7 +560,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Library Name"
@@ -576,7 +576,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 5
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 120
                     .ColumnWidth(3) = 120
                     .ColumnWidth(4) = 7
@@ -595,7 +595,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 4
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 200
                     .ColumnWidth(3) = 7
                     .ColumnText(1) = Nothing
@@ -643,7 +643,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 3
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 7
                     .ColumnText(1) = Nothing
                     .ColumnText(2) = "Patient Status Desc"
@@ -1054,7 +1054,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 6
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 120
                     .ColumnWidth(3) = 120
                     .ColumnWidth(4) = 47
@@ -1288,7 +1288,7 @@ Partial Friend Class frmReportFilter
                     .Clear()
                     .Columns = 4
                     .ColumnWidth(0) = 0
-                    .ColumnWidth(1) = mmGrouchoPictureWidth
+                    .ColumnWidth(1) = mcMisc.mmGrouchoPictureWidth
                     .ColumnWidth(2) = 167
                     .ColumnWidth(3) = 7
                     .ColumnText(1) = Nothing
@@ -1365,7 +1365,7 @@ Partial Friend Class frmReportFilter
                 ' subgroup keys, so they cannot be built by pattern from the others. This
                 ' layout hides columns 0 and 1 and shows only column 2, headed with the same
                 ' label as the tab.
-                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping1RelationshipLabel, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping1RelationshipLabel, False)), "Task Subgrouping 1"))
+                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping1RelationshipLabel, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping1RelationshipLabel, False)), "Task Subgrouping 1"))
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
@@ -1374,11 +1374,11 @@ Partial Friend Class frmReportFilter
                     .ColumnWidth(2) = 7
                     .ColumnText(0) = Nothing
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping1RelationshipLabel, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping1RelationshipLabel, False)), "Task Subgrouping 1")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping1RelationshipLabel, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping1RelationshipLabel, False)), "Task Subgrouping 1")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
             Case epmFilterTypes.TasksSubgrp2
-                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping2RelationshipLabel, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping2RelationshipLabel, False)), "Task Subgrouping 2"))
+                tabFilter.TabPages.Item(4 + iTable).Text = CStr(IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping2RelationshipLabel, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping2RelationshipLabel, False)), "Task Subgrouping 2"))
                 With cListBox 'frmReportFilter.lbx4
                     .Clear()
                     .Columns = 3
@@ -1387,7 +1387,7 @@ Partial Friend Class frmReportFilter
                     .ColumnWidth(2) = 7
                     .ColumnText(0) = Nothing
                     .ColumnText(1) = Nothing
-                    .ColumnText(2) = IIf(GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping2RelationshipLabel, False) <> Nothing, (GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping2RelationshipLabel, False)), "Task Subgrouping 2")
+                    .ColumnText(2) = IIf(mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping2RelationshipLabel, False) <> Nothing, (mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.TaskSubgrouping2RelationshipLabel, False)), "Task Subgrouping 2")
                     .ScrollBars = ListBoxScrollBarConstants.sbVertical
                 End With
             ' Any filter type not listed above lands here. Nothing has been changed yet,
@@ -1395,7 +1395,7 @@ Partial Friend Class frmReportFilter
             ' list stay as they were and the function returns the False set at the top.
             Case Else
                 ' The message names only the setup step, not the unmatched filter type value.
-                ShowMessageBox("Internal Error setting up Filter List Columns.", MsgBoxStyle.Exclamation, "")
+                mcMisc.ShowMessageBox("Internal Error setting up Filter List Columns.", MsgBoxStyle.Exclamation, "")
                 Exit Function
         End Select
 

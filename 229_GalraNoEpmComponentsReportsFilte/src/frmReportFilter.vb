@@ -99,7 +99,7 @@ Partial Friend Class frmReportFilter
     Public WithEvents optExcIncAll2 As RadioButton
     Public WithEvents optExcIncAll3 As RadioButton
     Public WithEvents optExcIncAll1 As RadioButton
-    Public WithEvents PrefLocationsFilterHelp As UI.NGEPMHelp
+    Public WithEvents PrefLocationsFilterHelp As UI.TALBETRAHelp
     Public WithEvents pnlSecurityItem As UI.MITAREXPanel
     Private WithEvents _chkSecurityItem_0 As CheckBox
     Private WithEvents _chkSecurityItem_1 As CheckBox

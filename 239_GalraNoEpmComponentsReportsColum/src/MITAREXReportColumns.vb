@@ -121,6 +121,83 @@
         DateTypeNotSet = 0
         DateFixed = 1
         DateVariable = 2
+        ' Another version's names (184 ReportLibrary).
+        Fixed = DateFixed
+        Variable = DateVariable
+        ' Another version's kinds of date (184 ReportLibrary), no counterpart here.
+        FISCAL = 18401
+        GREGORIAN = 18402
+        RELATIVE = 18403
+        FullDate = 18404
+        Years = 18405
+        DateUserDefined = 18406
+        DateOnly = 18407
+        dtAgo = 18408
+        cDFWD = 18409
+    End Enum
+
+    ''' <summary>
+    ''' A column's data type (184 ReportLibrary), the codes of 184 ZALRONIXColumn.FieldType and
+    ''' 134 ReportFilterType for the same kinds.
+    ''' </summary>
+    Public Enum DataType
+        DATE_Renamed = 2
+        INT_Renamed = 3
+        BOOL = 4
+        MONEY = 5
+        CHAR_Renamed = 6
+        DECIMAL_Renamed = 7
+        TIMESTAMP = 9
+    End Enum
+
+    ''' <summary>
+    ''' The kind of filter FilterType holds (184 ReportLibrary), the same codes as DataType.
+    ''' </summary>
+    Public Enum FilterTypes
+        DATE_Renamed = 2
+        NUMERIC = 3
+        CURRENCY = 5
+        ALPHANUMERIC = 6
+        TIMESTAMP = 9
+    End Enum
+
+    ''' <summary>
+    ''' The operator FilterExp holds (184 ReportLibrary): the values of 134 ReportFilter for the
+    ''' same operators; StartsWith has none there and takes the next free code.
+    ''' </summary>
+    Public Enum FILTER_EXPS
+        EqualsEquals = 1
+        DoesNotEqual = 2
+        GreaterThan = 3
+        LessThan = 4
+        Ge = 6
+        Le = 7
+        Between = 8
+        InExp = 9
+        NotInExp = 10
+        Contains = 11
+        StartsWith = 12
+    End Enum
+
+    ''' <summary>
+    ''' A column's kind as the patient report lists it (184 ReportLibrary).
+    ''' </summary>
+    Public Enum COLUMN_TYPES
+        TypeNone = 0
+        TypeText = 1
+        TypeNumber = 2
+        TypeDate = 3
+        TypeMoney = 4
+        TypePick = 5
+        TypeCustom = 6
+        TypeChar = 7
+    End Enum
+
+    ''' <summary>
+    ''' SubTotalType when a column has no subtotal (184 ReportLibrary).
+    ''' </summary>
+    Public Enum SubTotals
+        NONE = 0
     End Enum
 
 
@@ -135,6 +212,13 @@
         SQL_OR = 1
         SQL_NO = 2
         SQL_BLANK = 3
+        ' Another version's names (184 ReportLibrary); 2 means NOT there as here.
+        eANDOR_AND = SQL_AND
+        AndAnd = SQL_AND
+        eANDOR_OR = SQL_OR
+        OrOr = SQL_OR
+        OR_ = SQL_OR
+        NotAndNot = SQL_NO
     End Enum
 
 

@@ -7,6 +7,7 @@ namespace GalraNo.EMR.Dialogs.DrugInteraction.View
     using System.Linq;
     using System.Windows.Forms;
     using Controls.Grids;
+    using Data.Medication;
     using Data.Medication.DrugInteraction;
     using Data.Medication.Preference;
     using Data.Medication.Sig;

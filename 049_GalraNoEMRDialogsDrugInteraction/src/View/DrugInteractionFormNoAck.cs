@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using GalraNo.Controls;
 using GalraNo.Controls.Grids;
 using GalraNo.EMR.BusinessLogic;
+using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.Data.Medication.DrugInteraction;
 using GalraNo.EMR.Data.Medication.Preference;
 using GalraNo.EMR.Data.Medication.Sig;

@@ -22,6 +22,7 @@ using GalraNo.EMR.Dialogs.DrugInteraction.Model;
 using GalraNo.EMR.Data.Medication.DrugInteraction;
 using Infragistics.Shared;
 using GalraNo.Hie.Discrete.UI.Forms;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 
 
 namespace GalraNo.Hie.Discrete.UI.Controls

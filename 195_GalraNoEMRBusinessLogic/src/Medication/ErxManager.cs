@@ -7,6 +7,7 @@ using System.Data;
 using GalraNo.Core;
 using GalraNo.Data;
 using GalraNo.Erx;
+using GalraNo.Erx.Data;
 using GalraNo.EMR.Data;
 using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.Data.Medication.ERx;

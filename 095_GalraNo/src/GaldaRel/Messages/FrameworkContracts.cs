@@ -196,6 +196,8 @@ namespace GalraNo.GaldaRel.Contracts
     /// <summary>A processor of one queued message on the client or the server side.</summary>
     public interface iQueuedMessageProcessor
     {
+        bool ProcessMessageServer();
+        string LastErrorMsg { get; }
     }
 
     /// <summary>The portal server's answer to a posted message.</summary>

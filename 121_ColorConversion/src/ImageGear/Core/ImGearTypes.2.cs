@@ -620,7 +620,11 @@ namespace ImageGear.Core
         SPOT_COLOR_IS_UNKNOWN,
         CANT_ADD_COLOR_TO_COLORBOOK,
         CANT_CREATE_COLORBOOK,
-        MEDC_FAILURE
+        MEDC_FAILURE,
+        // Named by 060 (insurance card images): a toolkit call that finds no connection present.
+        IG_ERROR_NO_CONNECTION_PRESENT,
+        // Named by 094 (person photo): the error for a toolkit licence that has run out.
+        IMG_ERR_LICENSE_EXPIRED
 
     };
 

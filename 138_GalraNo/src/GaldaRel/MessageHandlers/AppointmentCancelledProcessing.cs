@@ -24,7 +24,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         true,
         true)]
     [MessageProcessorClassCategory(MessageProcessorProductCategory.GALDAREL)]
-    public sealed class CancelledAppointmentsNTier : QueuedMessageProcessorBase<Contracts.EPMAppointment, EPMAppointmentData>
+    public sealed class CancelledAppointmentsNTier : QueuedMessageProcessorBase<Appointments.EPMAppointment, EPMAppointmentData>
     {
         #region ctor
 

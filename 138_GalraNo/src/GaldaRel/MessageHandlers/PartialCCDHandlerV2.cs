@@ -53,7 +53,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
                 // when that task throws. The continuation reads it after the task ends and then
                 // skips the portal upload.
                 bool alertFlag = false;
-                PHR.PHRRequest updateReq = null;
+                PHRRequest updateReq = null;
                 PHR.PHRRequestCollection reqs = null;
                 Guardian.NGWebPerson updatePerson = null;
 
@@ -261,7 +261,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
                                         HandleException(exc, "ServerMessageSpecificProcessing");
                                         // The status change is stored by updateReq.Save after the
                                         // wait further down.
-                                        updateReq.Status = PHR.PHRRequest.RequestStatus.SentFail;
+                                        updateReq.Status = PHRRequest.RequestStatus.SentFail;
                                     }
                                 }
                             });
@@ -323,7 +323,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         /// Marks both the request and the document as failed and deleted. Save errors are only
         /// logged, so the caller never sees a throw from here.
         /// </summary>
-        private void UpdateErrorMessage(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, PHR.PHRRequest request, PHR.PHRDocument document,
+        private void UpdateErrorMessage(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, PHRRequest request, PHR.PHRDocument document,
                                         string errorMsg)
         {
             try
@@ -332,7 +332,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
                 request.LastErrorMessage = (errorMsg.Length < 1000)
                                                ? errorMsg
                                                : errorMsg.Substring(0, 999);
-                request.Status = PHR.PHRRequest.RequestStatus.Failed;
+                request.Status = PHRRequest.RequestStatus.Failed;
                 request.IsDeleted = true;
                 request.Save(cdb, m_ServiceUserAccount);
                 document.IsDeleted = true;

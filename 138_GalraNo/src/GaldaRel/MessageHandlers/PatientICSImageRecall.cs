@@ -12,7 +12,7 @@ using System.Data.Sql;
 using System.Linq;
 using System.Collections.Generic;
 
-using SerializationUtility = GalraNo.GaldaRel.Core.SerializationUtility;
+using SerializationUtility = GalraNo.RT.ComClient.SerializationUtility;
 using GalraNo.GaldaRel.Contracts;
 using GalraNo.GaldaRel.Messages;
 using GalraNo.GaldaRel.Managers;

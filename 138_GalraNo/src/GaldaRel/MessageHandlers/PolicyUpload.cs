@@ -57,7 +57,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
     true // Can Run as Recurring message
     ),
      GalraNo.GaldaRel.Attributes.MessageProcessorClassCategoryAttribute(
-    GalraNo.GaldaRel.Attributes.MessageProcessorProductCategory.Messages)]
+    MessageProcessorProductCategory.Messages)]
     public class TemplateSetMemberUpload : MessageProcessorBase<GaldaRelTemplateSetMember>
     {
         /// <summary>
@@ -80,7 +80,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
         "Template Image Upload transaction",//Description
         true // Can Run as Recurring message
         ),
-     GalraNo.GaldaRel.Attributes.MessageProcessorClassCategoryAttribute(GalraNo.GaldaRel.Attributes.MessageProcessorProductCategory.Messages)
+     GalraNo.GaldaRel.Attributes.MessageProcessorClassCategoryAttribute(MessageProcessorProductCategory.Messages)
     ]
     public class TemplateImageUpload : MessageProcessorBase<GaldaRelTemplateImage>
     {
@@ -143,7 +143,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
     true // Can Run as Recurring message
     ),
      GalraNo.GaldaRel.Attributes.MessageProcessorClassCategoryAttribute(
-    GalraNo.GaldaRel.Attributes.MessageProcessorProductCategory.Messages)]
+    MessageProcessorProductCategory.Messages)]
     public sealed class TemplateAssignmentCompleted : MessageProcessorBase<GaldaRelTemplateAssignment>
     {
         /// <summary>
@@ -167,7 +167,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
     true // Can Run as Recurring message
     ),
      GalraNo.GaldaRel.Attributes.MessageProcessorClassCategoryAttribute(
-    GalraNo.GaldaRel.Attributes.MessageProcessorProductCategory.Messages)]
+    MessageProcessorProductCategory.Messages)]
     public sealed class TemplateMemberFormCompleted : MessageProcessorBase<GaldaRelPatientTemplateData>
     {
         /// <summary>

@@ -28,7 +28,7 @@ namespace GalraNo.NextMD.MessageHandlers
     /// ENHANCED PBM & ERX END USER COMMUNICATIONS PROTOCOL eligibility requests and responses
     /// </summary>
     [MessageProcessorClassAttribute("RX270V2","A008110D-5C45-4753-A286-0C88DAD7526A","Mail-Order Eligibility Request","Eligibility Requested",true)]
-	[MessageProcessorClassCategoryAttribute(Attributes.MessageProcessorProductCategory.GalraNoServices)]
+	[MessageProcessorClassCategoryAttribute(MessageProcessorProductCategory.GalraNoServices)]
 	public sealed class EligibityCheckV2 : MessageProcessorBase<NGWebObject>
 	{
 		#region "Public Methods"

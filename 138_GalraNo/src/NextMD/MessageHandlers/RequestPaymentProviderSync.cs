@@ -57,7 +57,7 @@ namespace GalraNo.NextMD.MessageHandlers
                     msg.Type = "PP_SYNC";
                     msg.NXPracticeGUID = MessageHeader.NXPracticeGUID;
                     string coll_string = SerializationUtility.ToXml(coll);
-                    msg.FileAttachment = new NextMD.Messages.NextMDFileAttachment(msg, VirtualDirectories.OnlineStatements, UtilityFunctions.ConvertStringToByteArray(coll_string));
+                    msg.FileAttachment = new NextMDFileAttachment(msg, VirtualDirectories.OnlineStatements, UtilityFunctions.ConvertStringToByteArray(coll_string));
                     msg.Save(cdb, m_ServiceUserAccount);
                 }
             

@@ -82,7 +82,7 @@ namespace GalraNo.NextMD.MessageHandlers
 					}
 				}
 
-				import = new GalraNo.NextMD.Messages.NextMDImportMessageCollection(cdb, 100);
+				import = new NextMDImportMessageCollection(cdb, 100);
 				foreach (NextMDImportMessage import_message in import)
 				{
 					if (import_message.Type == TestHelper.eMessageTypes.PING_SYS.ToString())
@@ -121,13 +121,13 @@ namespace GalraNo.NextMD.MessageHandlers
 			NextMDExportMessageCollection export;
 			NextMDImportMessageCollection import;
 			List<iNextMDMessage> retMessages = new List<iNextMDMessage>();
-            GalraNo.NextMD.Practice.NextMDSystemCollection systems;
+            NextMDSystemCollection systems;
 			using (ClientDatabaseConnection cdb = this.GetClientDBConnection())
 			{
-				systems = new GalraNo.NextMD.Practice.NextMDSystemCollection(cdb);
+				systems = new NextMDSystemCollection(cdb);
 				// One heartbeat is exported for each system row, so the number of PING_SYS exports
 				// added grows with the number of systems.
-				foreach (GalraNo.NextMD.Practice.NextMDSystem sys in systems)
+				foreach (NextMDSystem sys in systems)
 				{
 					CommServiceSystemLevelHeartBeat systemLevelHeartBeat = new CommServiceSystemLevelHeartBeat(new NextMDSiteInfo(string.Empty,cdb.DatabaseAttributes.Version.ToString(),cdb.DataSourceName), sys);
 					// If setting the fixed version string throws, "UNKNOWN" is set instead, and
@@ -189,7 +189,7 @@ namespace GalraNo.NextMD.MessageHandlers
 					}
 				}
 
-				import = new GalraNo.NextMD.Messages.NextMDImportMessageCollection(cdb, 100);
+				import = new NextMDImportMessageCollection(cdb, 100);
 				foreach (NextMDImportMessage import_message in import)
 				{
 					if (import_message.Type == TestHelper.eMessageTypes.PING_SYS.ToString())

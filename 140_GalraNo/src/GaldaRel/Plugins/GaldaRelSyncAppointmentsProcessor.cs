@@ -46,7 +46,7 @@ namespace GalraNo.GaldaRel.Plugins
                 string temp =string.Empty;
                 editData.InitializeApptExportInDB(ref temp);
                 if (!string.IsNullOrEmpty(temp))
-                    this.FireEvent("Errors occured while initializing Export Audit functionality " + temp, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.WARN);
+                    this.FireEvent("Errors occured while initializing Export Audit functionality " + temp, enumQueueProcessorMessageType.WARN);
 
             }
             catch (Exception ex) 
@@ -68,12 +68,12 @@ namespace GalraNo.GaldaRel.Plugins
             {
                  m_LastPollTime = m_LastRunTime;
             }
-            FireEvent(string.Format("m_LastPollTime {0}, m_LastRunTime {1}", m_LastPollTime, m_LastRunTime), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+            FireEvent(string.Format("m_LastPollTime {0}, m_LastRunTime {1}", m_LastPollTime, m_LastRunTime), enumQueueProcessorMessageType.Verbose);
             GaldaRelSyncAppointmentsConfig config = (GaldaRelSyncAppointmentsConfig)this.Config;
 
             //for custom appointment updates
             var customSyncMode = !string.IsNullOrEmpty(config.CustomProcedureName.Trim());
-            FireEvent(string.Format("customSyncMode {0}", customSyncMode), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+            FireEvent(string.Format("customSyncMode {0}", customSyncMode), enumQueueProcessorMessageType.Verbose);
             if (customSyncMode)
             {
                 UpdateEPMAppointments(config.CustomProcedureName);
@@ -85,23 +85,23 @@ namespace GalraNo.GaldaRel.Plugins
             // already been saved.
             if (assocs.Length == 0)
             {
-                this.FireEvent("No practices configured for appointment reminders", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                this.FireEvent("No practices configured for appointment reminders", enumQueueProcessorMessageType.Verbose);
                 return string.Empty;
             }
             // The interval is computed once, before the loop, so every practice in this pass is
             // compared against the same value. For example, with MinApptSyncHrsInterval = 4 and
             // the last poll 3 hours ago, 3 < 4 and no practice is exported this pass.
             var interval = DateTime.Now - m_LastPollTime.Value;
-            FireEvent(string.Format("interval {0} hours", interval.TotalHours), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
-            this.FireEvent("Beginning Appointment Reminder", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+            FireEvent(string.Format("interval {0} hours", interval.TotalHours), enumQueueProcessorMessageType.Verbose);
+            this.FireEvent("Beginning Appointment Reminder", enumQueueProcessorMessageType.Verbose);
 
 
             foreach (AppointmentReminderConfiguration cfg in assocs)
             {
-                this.FireEvent("Sending Appointments for practice" + cfg.Id, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                this.FireEvent("Sending Appointments for practice" + cfg.Id, enumQueueProcessorMessageType.Verbose);
                 try
                 {
-                    FireEvent(string.Format("interval {0} hours, config.MinApptSyncHrsInterval {1}", interval.TotalHours, config.MinApptSyncHrsInterval), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                    FireEvent(string.Format("interval {0} hours, config.MinApptSyncHrsInterval {1}", interval.TotalHours, config.MinApptSyncHrsInterval), enumQueueProcessorMessageType.Verbose);
                     // When the interval is below the minimum, only the export is skipped;
                     // reminders below still run for selected practices.
                     if (interval.TotalHours >= config.MinApptSyncHrsInterval)
@@ -110,10 +110,10 @@ namespace GalraNo.GaldaRel.Plugins
                     }
                     else
                     {
-                        this.FireEvent("Skipping appointments export for practice" + cfg.Id, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                        this.FireEvent("Skipping appointments export for practice" + cfg.Id, enumQueueProcessorMessageType.Verbose);
                     }
 
-                    FireEvent(string.Format("cfg.IsSelected {0},  customSyncMode {1}", cfg.IsSelected, customSyncMode), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                    FireEvent(string.Format("cfg.IsSelected {0},  customSyncMode {1}", cfg.IsSelected, customSyncMode), enumQueueProcessorMessageType.Verbose);
                     // Reminders are sent only outside custom mode, because custom mode already
                     // queues reminder messages from UpdateEPMAppointments(string).
                     if (cfg.IsSelected && !customSyncMode){
@@ -125,7 +125,7 @@ namespace GalraNo.GaldaRel.Plugins
                     // A failure for one practice is reported and logged here so the loop moves on
                     // to the next practice.
                     this.SendErrorNotification(GalraNo.GaldaRel.UtilityFunctions.RecursiveExceptionMessage(e));
-                    this.FireEvent(e.Message, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Error);
+                    this.FireEvent(e.Message, enumQueueProcessorMessageType.Error);
                     // The handler is told not to show a dialog, since this runs as a background
                     // job with no user to dismiss it.
                     GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
@@ -137,7 +137,7 @@ namespace GalraNo.GaldaRel.Plugins
                     // its interval from m_LastRunTime. The interval variable above is not
                     // recomputed, so later practices in this pass are unaffected.
                     m_LastPollTime = m_LastRunTime;
-                    this.FireEvent("Finishing Appointment Reminder", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                    this.FireEvent("Finishing Appointment Reminder", enumQueueProcessorMessageType.Verbose);
                 }
             }
             return String.Empty;
@@ -192,13 +192,13 @@ namespace GalraNo.GaldaRel.Plugins
                                 rec.ProviderId = "00000000-0000-0000-0000-000000000000";
                             }
                         }
-                        this.FireTransCompleteEvent("Exporting Appointment Information : " + rec.Id, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
+                        this.FireTransCompleteEvent("Exporting Appointment Information : " + rec.Id, enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
                         // Created and modified fields are stamped with the service account id,
                         // passed through ReplaceGuidChars.
                         rec.CreatedBy = GalraNo.GaldaRel.UtilityFunctions.ReplaceGuidChars(ServiceAccount.Id);
                         rec.ModifiedBy = GalraNo.GaldaRel.UtilityFunctions.ReplaceGuidChars(ServiceAccount.Id);
                         msgcoll.Add(this.CreateExportMessage(rec));
-                        this.FireEvent("Adding/updating new appointment to audit table", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                        this.FireEvent("Adding/updating new appointment to audit table", enumQueueProcessorMessageType.Verbose);
                         // The audit row for the record is written before its batch is saved.
                         EPMAppointment.AuditAppointmentExport(con, rec, false);
                         //save after 30 messages, because it is causing some issues with oversized datasets
@@ -214,7 +214,7 @@ namespace GalraNo.GaldaRel.Plugins
                     catch (Exception e)
                     {
                         this.SendErrorNotification(GalraNo.GaldaRel.UtilityFunctions.RecursiveExceptionMessage(e));
-                        this.FireEvent(e.Message, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Error);
+                        this.FireEvent(e.Message, enumQueueProcessorMessageType.Error);
                         GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                         GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(e, this.m_LogName);
                     }
@@ -287,7 +287,7 @@ namespace GalraNo.GaldaRel.Plugins
                                 rec.ProviderId = "00000000-0000-0000-0000-000000000000";
                             }
                         }
-                        this.FireTransCompleteEvent("Exporting Appointment Information : " + rec.Id, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
+                        this.FireTransCompleteEvent("Exporting Appointment Information : " + rec.Id, enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
                         // The export message is stamped with the system account. The reminder
                         // message further down restamps the same record with the service account
                         // before it is serialized.
@@ -298,8 +298,8 @@ namespace GalraNo.GaldaRel.Plugins
                         // records: 16 × 2 = 32.
                         msgcoll.Add(this.CreateExportMessage(rec));
 
-                        this.FireTransCompleteEvent("Sending Custom Appointment Notification : " + rec.Id, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
-                        this.FireEvent("apptId:" + rec.AppointmentId, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                        this.FireTransCompleteEvent("Sending Custom Appointment Notification : " + rec.Id, enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
+                        this.FireEvent("apptId:" + rec.AppointmentId, enumQueueProcessorMessageType.Verbose);
                         // Template overrides are looked up per appointment within the record's
                         // practice.
                         var aptResXref = new ApptNotificationXrefCollection(con, rec.NXPracticeId, rec.AppointmentId);
@@ -313,9 +313,9 @@ namespace GalraNo.GaldaRel.Plugins
                             rec.PlainTextId = tempXref.PlainTextTemplateId;
                             rec.SmsTextId = tempXref.SmsTemplateId;
 
-                            this.FireEvent("Found match", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                            this.FireEvent("Found match", enumQueueProcessorMessageType.Verbose);
                             this.FireEvent(string.Format("aptId: {0} htmlTempateId: {1} plainTemplateId: {2} smsTempalteId: {3}", rec.AppointmentId,
-                              rec.HtmlTextId, rec.PlainTextId, rec.SmsTextId), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                              rec.HtmlTextId, rec.PlainTextId, rec.SmsTextId), enumQueueProcessorMessageType.Verbose);
                         }
 
                         if (string.IsNullOrEmpty(rec.ProviderId))
@@ -346,12 +346,12 @@ namespace GalraNo.GaldaRel.Plugins
                             }
                         }
 
-                        this.FireTransCompleteEvent("Sending Appointment Reminder : " + rec.Id, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
+                        this.FireTransCompleteEvent("Sending Appointment Reminder : " + rec.Id, enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
                         rec.CreatedBy = GalraNo.GaldaRel.UtilityFunctions.ReplaceGuidChars(ServiceAccount.Id);
                         rec.ModifiedBy = GalraNo.GaldaRel.UtilityFunctions.ReplaceGuidChars(ServiceAccount.Id);
                         msgcoll.Add(this.CreateExportMessage2(rec));
 
-                        this.FireEvent("Adding/updating new appointment to audit table", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                        this.FireEvent("Adding/updating new appointment to audit table", enumQueueProcessorMessageType.Verbose);
                         // Audited with true here, while the per-practice export passes false.
                         EPMAppointment.AuditAppointmentExport(con, rec, true);
                         
@@ -368,7 +368,7 @@ namespace GalraNo.GaldaRel.Plugins
                     catch (Exception e)
                     {
                         this.SendErrorNotification(GalraNo.GaldaRel.UtilityFunctions.RecursiveExceptionMessage(e));
-                        this.FireEvent(e.Message, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Error);
+                        this.FireEvent(e.Message, enumQueueProcessorMessageType.Error);
                         GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                         GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(e, this.m_LogName);
                     }
@@ -417,7 +417,7 @@ namespace GalraNo.GaldaRel.Plugins
                 this.m_LastAptProcessedModifyTime = m_LastRunTime.AddDays(-1);
             }
             FireEvent(string.Format("Finished getting m_LastAptProcessedModifyTime {0} for practice {1} ",
-               m_LastAptProcessedModifyTime, practiceId), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+               m_LastAptProcessedModifyTime, practiceId), enumQueueProcessorMessageType.Verbose);
         }
 
         /// <summary>
@@ -441,7 +441,7 @@ namespace GalraNo.GaldaRel.Plugins
                 this.HandleException(e, "SaveLastProcessedAptModifyTime()");
             }
             FireEvent(string.Format("Finished saving m_LastAptProcessedModifyTime {0} for practice {1} ",
-               datetime.ToString(), practiceId), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+               datetime.ToString(), practiceId), enumQueueProcessorMessageType.Verbose);
 
         }
 
@@ -452,15 +452,15 @@ namespace GalraNo.GaldaRel.Plugins
         /// </summary>
         private void SendAppointmentReminder(AppointmentReminderConfiguration cfg)
         {
-            FireEvent("Beginning of SendAppointmentReminder", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+            FireEvent("Beginning of SendAppointmentReminder", enumQueueProcessorMessageType.Verbose);
             GaldaRelExportMessageCollection msgcoll = new GaldaRelExportMessageCollection();
             ExportAuditData EditData = new ExportAuditData();
             using (ClientDatabaseConnection con = this.GetDBConnection())
             {
                 GaldaRelSyncAppointmentsConfig config = (GaldaRelSyncAppointmentsConfig)this.Config;
-                FireEvent(string.Format("reminderPeroid: {0} PracticeId {1}", config.ReminderTimePeriod.ToString(), cfg.Id), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                FireEvent(string.Format("reminderPeroid: {0} PracticeId {1}", config.ReminderTimePeriod.ToString(), cfg.Id), enumQueueProcessorMessageType.Verbose);
                 EPMAppointmentCollection appts = new EPMAppointmentCollection(con, DateTime.Now, (int)config.ReminderTimePeriod, new string[] { cfg.Id });
-                FireEvent(string.Format("# of apppointment for reminding: {0}", appts.Count), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                FireEvent(string.Format("# of apppointment for reminding: {0}", appts.Count), enumQueueProcessorMessageType.Verbose);
 
                 ApptNotificationXrefCollection aptResXref = new ApptNotificationXrefCollection();
 
@@ -489,12 +489,12 @@ namespace GalraNo.GaldaRel.Plugins
 
                     // The count logged is of all entries, deleted ones included, not only active
                     // ones.
-                    this.FireEvent(string.Format("# of customEvents: {0}", temp.Length), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                    this.FireEvent(string.Format("# of customEvents: {0}", temp.Length), enumQueueProcessorMessageType.Verbose);
                 }
                 catch (Exception e)
                 {
                     this.SendErrorNotification(GalraNo.GaldaRel.UtilityFunctions.RecursiveExceptionMessage(e));
-                    this.FireEvent(e.Message, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Error);
+                    this.FireEvent(e.Message, enumQueueProcessorMessageType.Error);
                     GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                     GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(e, this.m_LogName);
                 }
@@ -506,12 +506,12 @@ namespace GalraNo.GaldaRel.Plugins
                     try
                     {
                         aptResXref = new ApptNotificationXrefCollection(con, DateTime.Now, (int)config.ReminderTimePeriod, cfg.Id);
-                        this.FireEvent(string.Format("# of aptResXref: {0}", aptResXref.Count), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                        this.FireEvent(string.Format("# of aptResXref: {0}", aptResXref.Count), enumQueueProcessorMessageType.Verbose);
                     }
                     catch (Exception e)
                     {
                         this.SendErrorNotification(GalraNo.GaldaRel.UtilityFunctions.RecursiveExceptionMessage(e));
-                        this.FireEvent(e.Message, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Error);
+                        this.FireEvent(e.Message, enumQueueProcessorMessageType.Error);
                         GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                         GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(e, this.m_LogName);
                     }
@@ -519,7 +519,7 @@ namespace GalraNo.GaldaRel.Plugins
 
                 foreach (AppointmentInformation.EPMAppointment rec in appts)
                 {
-                    this.FireEvent("apptId:" + rec.AppointmentId, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                    this.FireEvent("apptId:" + rec.AppointmentId, enumQueueProcessorMessageType.Verbose);
 
                     var hasSent = false;
                     // Appointments already recorded as sent are skipped entirely: no message and
@@ -528,10 +528,10 @@ namespace GalraNo.GaldaRel.Plugins
 
                     if (!hasSent)
                     {
-                        this.FireEvent(string.Format("using custom event? {0}", customEvent.ToString()), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                        this.FireEvent(string.Format("using custom event? {0}", customEvent.ToString()), enumQueueProcessorMessageType.Verbose);
                         if (customEvent)
                         {
-                            this.FireEvent("checking aptResXref", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                            this.FireEvent("checking aptResXref", enumQueueProcessorMessageType.Verbose);
                             // Matched by AppointmentId within the prefetched set. With no match,
                             // the record keeps its default template ids.
                             ApptNotificationXref temp = (from qq in aptResXref where qq.AppointmentId == rec.AppointmentId select qq).FirstOrDefault();
@@ -543,9 +543,9 @@ namespace GalraNo.GaldaRel.Plugins
                                 rec.SmsTextId = temp.SmsTemplateId;
 
 
-                                this.FireEvent("Found match", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                                this.FireEvent("Found match", enumQueueProcessorMessageType.Verbose);
                                 this.FireEvent(string.Format("aptId: {0} htmlTempateId: {1} plainTemplateId: {2} smsTempalteId: {3}", rec.AppointmentId,
-                                  rec.HtmlTextId, rec.PlainTextId, rec.SmsTextId), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                                  rec.HtmlTextId, rec.PlainTextId, rec.SmsTextId), enumQueueProcessorMessageType.Verbose);
                             }
                         }
 
@@ -579,7 +579,7 @@ namespace GalraNo.GaldaRel.Plugins
                                 }
 
                             }
-                            this.FireTransCompleteEvent("Sending Appointment Reminder : " + rec.Id, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
+                            this.FireTransCompleteEvent("Sending Appointment Reminder : " + rec.Id, enumQueueProcessorMessageType.Trans, 0, true, BRILELIX_TYPE_ID);
                             rec.CreatedBy = GalraNo.GaldaRel.UtilityFunctions.ReplaceGuidChars(ServiceAccount.Id);
                             rec.ModifiedBy = GalraNo.GaldaRel.UtilityFunctions.ReplaceGuidChars(ServiceAccount.Id);
 
@@ -598,12 +598,12 @@ namespace GalraNo.GaldaRel.Plugins
                         catch (Exception e)
                         {
                             this.SendErrorNotification(GalraNo.GaldaRel.UtilityFunctions.RecursiveExceptionMessage(e));
-                            this.FireEvent(e.Message, GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Error);
+                            this.FireEvent(e.Message, enumQueueProcessorMessageType.Error);
                             GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                             GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(e, this.m_LogName);
                         }
 
-                        this.FireEvent("Adding/updating new appointment to audit table", GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+                        this.FireEvent("Adding/updating new appointment to audit table", enumQueueProcessorMessageType.Verbose);
                         // This runs outside the try block above, so an appointment is audited even
                         // when building or saving its message threw.
                         EPMAppointment.AuditAppointmentExport(con, rec, true);
@@ -641,7 +641,7 @@ namespace GalraNo.GaldaRel.Plugins
                 return cmpData.IsSelected == true && cmpData.IsDeleted == false;
             };
             activePractices = cfgs.FindAll(selectedFilter);
-            this.FireEvent(string.Format("Finished checking practice_as table, {0} practices returned", activePractices.Count), GalraNo.GaldaRel.Messages.enumQueueProcessorMessageType.Verbose);
+            this.FireEvent(string.Format("Finished checking practice_as table, {0} practices returned", activePractices.Count), enumQueueProcessorMessageType.Verbose);
             if (activePractices.Count > 0)
                 return activePractices.ToArray();
 
@@ -710,7 +710,7 @@ namespace GalraNo.GaldaRel.Plugins
                 msg.MessageTypeGUID = "A008110D-5C45-4753-A286-0C88DAD7526A";
                 msg.Type = BRILELIX_TYPE_ID;
                 msg.NXPracticeGUID = rec.NXPracticeId;
-                msg.Message = GalraNo.GaldaRel.Core.SerializationUtility.ToXml(rec);
+                msg.Message = SerializationUtility.ToXml(rec);
 
                 return msg;
             }
@@ -733,7 +733,7 @@ namespace GalraNo.GaldaRel.Plugins
                 msg.MessageTypeGUID = "A008110D-5C45-4753-A286-0C88DAD7526A";
                 msg.Type = BRILELIX_TYPE_ID2;
                 msg.NXPracticeGUID = rec.NXPracticeId;
-                msg.Message = GalraNo.GaldaRel.Core.SerializationUtility.ToXml(rec);
+                msg.Message = SerializationUtility.ToXml(rec);
 
                 return msg;
             }

@@ -125,7 +125,7 @@ namespace GalraNo.GaldaRel.Plugins
 				retVal = UtilityFunctions.RecursiveExceptionMessage(ex);
 				// This global flag is cleared before handling so a service job never tries to show
 				// a dialog.
-				Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+				GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
 				MessageHandling.HandleException(ex, m_LogName);
 			} 
 			finally

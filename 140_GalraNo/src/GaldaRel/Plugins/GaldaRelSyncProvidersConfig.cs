@@ -144,7 +144,7 @@ namespace GalraNo.GaldaRel.Plugins
                             exportMessage.NXEnterpriseGUID = practice.NxEnterpriseId;
                             // The message body is the provider's XML, taken after the practice id
                             // has been set.
-                            exportMessage.Message = GalraNo.GaldaRel.Messages.SerializationUtility.ToXml(provider);
+                            exportMessage.Message = SerializationUtility.ToXml(provider);
 
                             // Each message is saved on its own; an exception here skips every
                             // provider after it, and earlier saves stay in place.
@@ -161,7 +161,7 @@ namespace GalraNo.GaldaRel.Plugins
 				// Errors are caught and returned as text rather than rethrown, so the scheduler
 				// keeps running after a failed pass.
 				retVal = UtilityFunctions.RecursiveExceptionMessage(ex);
-				Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+				GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
 				MessageHandling.HandleException(ex, m_LogName);
 			} 
 			finally

@@ -102,12 +102,12 @@ namespace GalraNo.GaldaRel.Plugins
             using (ClientDatabaseConnection cdb = this.GetDBConnection())
             {
                 CoreDataObjs.ExportAuditData data =  null;
-                FireEvent("Audit Export functionality will be used", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                FireEvent("Audit Export functionality will be used", enumQueueProcessorMessageType.DEBUG_MSG);
                 // The config is passed three times because it fills all three settings roles that
                 // ExportAuditData expects.
                 data = new CoreDataObjs.ExportAuditData(this.Config, this.Config, this.Config);
 
-                FireEvent("Testing initial load in audit table", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                FireEvent("Testing initial load in audit table", enumQueueProcessorMessageType.DEBUG_MSG);
                 InitializeExportAudit(cdb, data);
             }
         }
@@ -141,7 +141,7 @@ namespace GalraNo.GaldaRel.Plugins
             {
                 using (ClientDatabaseConnection cdb = this.GetDBConnection())
                 {                  
-                        this.FireEvent("Beginning Bulk Medication Assignemnt Export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                        this.FireEvent("Beginning Bulk Medication Assignemnt Export", enumQueueProcessorMessageType.DEBUG_MSG);
                         // The presence of this table decides which mode the cycle uses. With it,
                         // records are selected from the audit table; without it, they are selected
                         // by last run time.
@@ -152,7 +152,7 @@ namespace GalraNo.GaldaRel.Plugins
 
                         if (auditEnabled)
                         {
-                            this.FireEvent("Adding/updating new medications to audit table", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                            this.FireEvent("Adding/updating new medications to audit table", enumQueueProcessorMessageType.DEBUG_MSG);
                             // The audit rows must be refreshed before the collection below is
                             // built, or new changes would not be picked up until the next cycle.
                             CoreDataObjs.ExportAuditData.AddMedsAuditRecordsForExport(cdb);
@@ -170,11 +170,11 @@ namespace GalraNo.GaldaRel.Plugins
 
                         foreach (Medications.PatientMedication rec in medColl)
                         {
-                            FireEvent("Processing Medication Assignment : " + rec.Id, CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                            FireEvent("Processing Medication Assignment : " + rec.Id, enumQueueProcessorMessageType.DEBUG_MSG);
                             expCol.Add(CreateExportMessage(rec));                            
                             auditRecords.Add(rec.Id);
 
-                            FireTransCompleteEvent("Medication Assingment Processed : " + rec.Id, CommonMessages.enumQueueProcessorMessageType.EXPORT_INFO, 0, true, transactGuid);
+                            FireTransCompleteEvent("Medication Assingment Processed : " + rec.Id, enumQueueProcessorMessageType.EXPORT_INFO, 0, true, transactGuid);
                             // A batch is flushed once it passes 30 entries, so full batches hold
                             // 31 messages. For example, 70 records become two saves of 31 and a
                             // final save of 8.
@@ -235,7 +235,7 @@ namespace GalraNo.GaldaRel.Plugins
                                     // Each deletion is saved as a single message, not in a batch,
                                     // so it can be marked complete on its own.
                                     CreateExportMessage(rec).Save(cdb, this.m_ServiceAccount);
-                                    FireTransCompleteEvent("Medication Assingment Processed : " + rec.Id, CommonMessages.enumQueueProcessorMessageType.EXPORT_INFO, 0, true, transactGuid);
+                                    FireTransCompleteEvent("Medication Assingment Processed : " + rec.Id, enumQueueProcessorMessageType.EXPORT_INFO, 0, true, transactGuid);
                                     // Now that we have successfull exported audit data, mark it as complete so that it is not picked in future
                                     CoreDataObjs.ExportAuditData.MarkAuditRecordsComplete(cdb, new[] { rec.Id });
                                 }
@@ -267,7 +267,7 @@ namespace GalraNo.GaldaRel.Plugins
                 // Runs on both success and failure, so no messages remain in the collection after
                 // the cycle ends.
                 expCol.Clear();
-                this.FireEvent("Finishing Bulk Medication Assignment Export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);                
+                this.FireEvent("Finishing Bulk Medication Assignment Export", enumQueueProcessorMessageType.DEBUG_MSG);                
             }
 
             return lastException;
@@ -287,13 +287,13 @@ namespace GalraNo.GaldaRel.Plugins
             data.InitializeExportInDB(ref error);
             if (!string.IsNullOrEmpty(error))
             {
-                FireEvent("Errors occured while initializing Export Audit functionality " + error, CommonMessages.enumQueueProcessorMessageType.ERROR);
+                FireEvent("Errors occured while initializing Export Audit functionality " + error, enumQueueProcessorMessageType.ERROR);
             }
             data.CreateExportStProc(ref error);
 
             if (!string.IsNullOrEmpty(error))
             {
-                FireEvent("Errors occured while creating Export Audit stored procedure functionality " + error, CommonMessages.enumQueueProcessorMessageType.ERROR);
+                FireEvent("Errors occured while creating Export Audit stored procedure functionality " + error, enumQueueProcessorMessageType.ERROR);
             }
             #region Implement Initial Load Export
             // A null result means no initial load has been recorded yet. This is the only case in
@@ -306,10 +306,10 @@ namespace GalraNo.GaldaRel.Plugins
                 // early return below, that record exists but no audit rows are added and nothing
                 // is queued.
                 initialRecord = data.CreateInitialMedLoadRecordInProgress();
-                FireEvent("Initializing import of the medical records from the server. Inserting/Updating audit records for export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                FireEvent("Initializing import of the medical records from the server. Inserting/Updating audit records for export", enumQueueProcessorMessageType.DEBUG_MSG);
                 if(initialRecord.NXPracticesList == null || initialRecord.NXPracticesList.Length == 0)
                 {
-                    FireEvent("Required list of practice was not provided. Cancelling initial medications export.", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                    FireEvent("Required list of practice was not provided. Cancelling initial medications export.", enumQueueProcessorMessageType.DEBUG_MSG);
                     return;
                 }
                 // Fills the audit table with the records to export, so the initial load is then
@@ -325,11 +325,11 @@ namespace GalraNo.GaldaRel.Plugins
                 // Any status other than Complete is reported as still in progress.
                 if (initialRecord.ItemExportStatus == GalraNo.GaldaRel.Contracts.ExportAudit.ExportStatus.Complete)
                 {
-                    FireEvent("Initial import of the medical records from the server was finished.", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                    FireEvent("Initial import of the medical records from the server was finished.", enumQueueProcessorMessageType.DEBUG_MSG);
                 }
                 else
                 {
-                    FireEvent("Initial import of the medical records from the server is in progress.", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);                    
+                    FireEvent("Initial import of the medical records from the server is in progress.", enumQueueProcessorMessageType.DEBUG_MSG);                    
                 }
             }
 
@@ -484,7 +484,7 @@ namespace GalraNo.GaldaRel.Plugins
 
             try
             {
-                this.FireEvent("Beginning Bulk Medication Definition Export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                this.FireEvent("Beginning Bulk Medication Definition Export", enumQueueProcessorMessageType.DEBUG_MSG);
 
                 using (ClientDatabaseConnection cdb = this.GetDBConnection())
                 {
@@ -504,16 +504,16 @@ namespace GalraNo.GaldaRel.Plugins
                             // loop moves on to the next.
                             try
                             {
-                                if (Logging.Logger.LevelSettings.LogTrace)
+                                if (GalraNo.Core.Logging.Logger.LevelSettings.LogTrace)
                                 {
-                                    Logging.Logger.Trace(this.m_LogWriter, rec.ToString());
+                                    GalraNo.Core.Logging.Logger.Trace(this.m_LogWriter, rec.ToString());
                                 }
                                 // The same definition object is reused for every enterprise. The
                                 // message has to be built right after this assignment, before the
                                 // next enterprise overwrites it.
                                 rec.NXEnterpriseID = ent.Id;
                                 expCol.Add(CreateExportMessage(rec));
-                                this.FireTransCompleteEvent("Exporting Medication Definition : " + rec.Id, CommonMessages.enumQueueProcessorMessageType.EXPORT_INFO, 0, true, transactGuid);
+                                this.FireTransCompleteEvent("Exporting Medication Definition : " + rec.Id, enumQueueProcessorMessageType.EXPORT_INFO, 0, true, transactGuid);
                                 // This uses the same 31-message batch threshold as the assignment
                                 // export.
                                 if (expCol.Count > 30)
@@ -552,7 +552,7 @@ namespace GalraNo.GaldaRel.Plugins
             finally
             {
                 expCol.Clear();
-                this.FireEvent("Finishing Bulk Medication Definiton Export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);                
+                this.FireEvent("Finishing Bulk Medication Definiton Export", enumQueueProcessorMessageType.DEBUG_MSG);                
             }
 
             return lastEx;
@@ -668,7 +668,7 @@ namespace GalraNo.GaldaRel.Plugins
                 using (ClientDatabaseConnection cdb = this.GetDBConnection())
                 {
 
-                    this.FireEvent("Beginning Bulk Pharmacy Export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);
+                    this.FireEvent("Beginning Bulk Pharmacy Export", enumQueueProcessorMessageType.DEBUG_MSG);
                     // Pharmacies are selected by last run time. There is no audit table behind
                     // this export.
                     Practice.PharmacyDefinitionCollection ppts = new Practice.PharmacyDefinitionCollection(cdb, m_LastRunTime);
@@ -684,22 +684,22 @@ namespace GalraNo.GaldaRel.Plugins
                             {
                                 // This per-record progress event is raised with the ERROR message
                                 // type.
-                                this.FireEvent(string.Format("Processing Pharmacy {0} {1}", rec.Name, rec.Id), CommonMessages.enumQueueProcessorMessageType.ERROR);
-                                if (Logging.Logger.LevelSettings.LogTrace)
+                                this.FireEvent(string.Format("Processing Pharmacy {0} {1}", rec.Name, rec.Id), enumQueueProcessorMessageType.ERROR);
+                                if (GalraNo.Core.Logging.Logger.LevelSettings.LogTrace)
                                 {
-                                    Logging.Logger.Trace(this.m_LogWriter, rec.ToString());
+                                    GalraNo.Core.Logging.Logger.Trace(this.m_LogWriter, rec.ToString());
                                 }
                                 // The same pharmacy object is reused for every enterprise, so the
                                 // message is built straight after the ID is set.
                                 rec.NXEnterpiseID = ent.Id;
                                 expCol.Add(CreateExportMessage(rec));
-                                FireTransCompleteEvent("Pharmacy to be upload : " + rec.Id, CommonMessages.enumQueueProcessorMessageType.EXPORT_INFO, 0, true, BRILELIX_EXPORT_MESSAGE_TYPE);
+                                FireTransCompleteEvent("Pharmacy to be upload : " + rec.Id, enumQueueProcessorMessageType.EXPORT_INFO, 0, true, BRILELIX_EXPORT_MESSAGE_TYPE);
                                 // This uses the same batch threshold as the other exports: a save
                                 // happens at 31 messages.
                                 if (expCol.Count > 30)
                                 {
                                     CommonMessages.GaldaRelBulkExportMessage m = new CommonMessages.GaldaRelBulkExportMessage(expCol);
-                                    this.FireEvent("Exporting Bulk Message : " + m.Id, CommonMessages.enumQueueProcessorMessageType.EXPORT_INFO);
+                                    this.FireEvent("Exporting Bulk Message : " + m.Id, enumQueueProcessorMessageType.EXPORT_INFO);
                                     m.Save(cdb, this.m_ServiceAccount);
                                     m = null;
                                     expCol.Clear();
@@ -712,7 +712,7 @@ namespace GalraNo.GaldaRel.Plugins
                     if (expCol.Count > 0)
                     {
                         CommonMessages.GaldaRelBulkExportMessage m = new CommonMessages.GaldaRelBulkExportMessage(expCol);
-                        this.FireEvent("Exporting Bulk Message : " + m.Id, CommonMessages.enumQueueProcessorMessageType.EXPORT_INFO);
+                        this.FireEvent("Exporting Bulk Message : " + m.Id, enumQueueProcessorMessageType.EXPORT_INFO);
                         m.Save(cdb, this.m_ServiceAccount);
                         m = null;
                     }
@@ -728,7 +728,7 @@ namespace GalraNo.GaldaRel.Plugins
             finally
             {
                 expCol.Clear();
-                this.FireEvent("Finishing Bulk Pharmacy Export", CommonMessages.enumQueueProcessorMessageType.DEBUG_MSG);                
+                this.FireEvent("Finishing Bulk Pharmacy Export", enumQueueProcessorMessageType.DEBUG_MSG);                
             }
 
             return lastEx;

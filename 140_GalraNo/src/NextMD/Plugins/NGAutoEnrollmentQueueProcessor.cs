@@ -274,18 +274,18 @@ namespace GalraNo.NextMD.Plugins
 
                 using (var cdb = GetDBConnection())
                 {
-                    Core.Logging.Logger.Info(m_LogWriter, "Before checking if practice configuration information exists");
+                    GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Before checking if practice configuration information exists");
 
                     // No practice rows came from the saved settings, so they are fetched from the
                     // local database and cached on Config for later cycles.
                     if (practiceConfiguration == null)
                     {
-                        Core.Logging.Logger.Info(m_LogWriter, "Practice configuration is null. Trying to get from local db");
+                        GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Practice configuration is null. Trying to get from local db");
 
                         var appName = Config.Name;
                         var instanceName = Config.InstanceName;
 
-                        Core.Logging.Logger.Info(m_LogWriter, String.Format("App Name: {0}, Instance Name: {1}", appName, instanceName));
+                        GalraNo.Core.Logging.Logger.Info(m_LogWriter, String.Format("App Name: {0}, Instance Name: {1}", appName, instanceName));
 
                         var practices = new List<AutoEnrollConfig>();
                         var fetcher = new PracticeBulkEnrollConfigData(Config, Config, Config);
@@ -294,14 +294,14 @@ namespace GalraNo.NextMD.Plugins
 
                         if (configs != null)
                         {
-                            Core.Logging.Logger.Info(m_LogWriter, "Practice configuration is queried from local db");
+                            GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Practice configuration is queried from local db");
  
                             // The cast assumes the fetcher returns AutoEnrollConfig instances; any
                             // other IAutoEnrollConfig type throws here and ends the cycle.
                             foreach (IAutoEnrollConfig contract in configs )
                             {
                                 var autoEnrollConfig = (AutoEnrollConfig)contract;
-                                Core.Logging.Logger.Info(m_LogWriter, String.Format("Practice Id: {0}, Enable Bulk Enrollment: {1} ", autoEnrollConfig.NxPracticeId, autoEnrollConfig.EnableBulkEnroll.ToString()));
+                                GalraNo.Core.Logging.Logger.Info(m_LogWriter, String.Format("Practice Id: {0}, Enable Bulk Enrollment: {1} ", autoEnrollConfig.NxPracticeId, autoEnrollConfig.EnableBulkEnroll.ToString()));
                                 practices.Add(autoEnrollConfig);
                             }
                         }
@@ -309,7 +309,7 @@ namespace GalraNo.NextMD.Plugins
                         practiceConfiguration = practices.ToArray();
                         Config.PracticeConfiguration = practiceConfiguration;
 
-                        Core.Logging.Logger.Info(m_LogWriter, "Practice configuration is queried from local db and completed");
+                        GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Practice configuration is queried from local db and completed");
                     }
 
 
@@ -320,13 +320,13 @@ namespace GalraNo.NextMD.Plugins
                     }
                     catch (Exception listException)
                     {
-                        Core.Logging.Logger.Info(m_LogWriter, "Error getting pending auto enrollment list: " + listException.Message);
+                        GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Error getting pending auto enrollment list: " + listException.Message);
                         // Rethrown because without the pending list there is nothing to process;
                         // the outer catch handles it.
                         throw;
                     }
 
-                    Core.Logging.Logger.Info(m_LogWriter, "Number of pending auto enrollment records: " + personsToProcess.Count);
+                    GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Number of pending auto enrollment records: " + personsToProcess.Count);
 
                     var customProcedureName = this.Config.CustomProcedureName.Trim();
 
@@ -336,8 +336,8 @@ namespace GalraNo.NextMD.Plugins
 
                     foreach (var person in personsToProcess)
                     {
-                        Core.Logging.Logger.Info(m_LogWriter, "Begin to process Patient # " + x);
-                        Core.Logging.Logger.Info(m_LogWriter, String.Format("PersonId: {0} | NxPracticeId: {1} | Test Ind.: {2}:", person.PersonId, person.NxPracticeId, person.TestInd.ToString()));
+                        GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Begin to process Patient # " + x);
+                        GalraNo.Core.Logging.Logger.Info(m_LogWriter, String.Format("PersonId: {0} | NxPracticeId: {1} | Test Ind.: {2}:", person.PersonId, person.NxPracticeId, person.TestInd.ToString()));
 
 
                         // The limit applies only when MaxRecordsPerCycle is above 1. With a limit
@@ -380,10 +380,10 @@ namespace GalraNo.NextMD.Plugins
                             person.SecurityQuestionId = configToUse.SecurityQuestionId;
                             person.ForceChangeLoginCredentials = configToUse.ForceChangeCredentials;
 
-                            Core.Logging.Logger.Info(m_LogWriter, "Name of the stored procedure " + customProcedureName);
+                            GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Name of the stored procedure " + customProcedureName);
                             try
                             {
-                                Core.Logging.Logger.Info(m_LogWriter, "Length of the sp name # " + customProcedureName.Length);
+                                GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Length of the sp name # " + customProcedureName.Length);
                             }
                             catch
                             {
@@ -474,11 +474,11 @@ namespace GalraNo.NextMD.Plugins
                             {
                                 autoEnroller.Save(cdb, base.m_ServiceAccount);
 
-                                Core.Logging.Logger.Info(m_LogWriter, "created ngweb_enrollment record on the client side");
+                                GalraNo.Core.Logging.Logger.Info(m_LogWriter, "created ngweb_enrollment record on the client side");
 
                                 autoEnroller.Export(cdb, base.m_ServiceAccount);
 
-                                Core.Logging.Logger.Info(m_LogWriter, "created export messages");
+                                GalraNo.Core.Logging.Logger.Info(m_LogWriter, "created export messages");
 
                                 person.Status = (int)NextMDPersonToAutoEnroll.LoadStatus.BeginProcessing;
                                 person.StatusMessage = "Processing record ...";
@@ -490,16 +490,16 @@ namespace GalraNo.NextMD.Plugins
                         }
                         catch (Exception ex)
                         {
-                            Core.Logging.Logger.Error(m_LogWriter, "Auto Enrollment Error: " + ex.Message);
+                            GalraNo.Core.Logging.Logger.Error(m_LogWriter, "Auto Enrollment Error: " + ex.Message);
                             this.HandleException(ex, "Auto Enrollment Error:");
                         }
 
-                        Core.Logging.Logger.Info(m_LogWriter, "Finish processing Patient # " + x);
+                        GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Finish processing Patient # " + x);
                         x ++;
 
                     }
 
-                    Core.Logging.Logger.Info(m_LogWriter, "Total Patient Processed: " + (x-1));
+                    GalraNo.Core.Logging.Logger.Info(m_LogWriter, "Total Patient Processed: " + (x-1));
                 }
 
             }

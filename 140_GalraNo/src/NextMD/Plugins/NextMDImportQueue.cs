@@ -448,7 +448,7 @@ namespace GalraNo.NextMD.Plugins
                                             MemoryStream xmlStream = new MemoryStream(xmlBytes);
                                             XmlTextReader xmlReader = new XmlTextReader(xmlStream);
                                             xmlReader.XmlResolver = null;
-                                            nTierMsg = (GalraNo.NextMD.Contracts.QueuedMessage)serializer.Deserialize(xmlReader);
+                                            nTierMsg = (QueuedMessage)serializer.Deserialize(xmlReader);
 
                                             // Queued-message files have no message type GUID of
                                             // their own. The handler key is built from this fixed

@@ -1,0 +1,26 @@
+using System;
+using System.Globalization;
+
+namespace GalraNo.EMR.Data
+{
+    /// <summary>Date helpers shared by the EMR data helpers.</summary>
+    public class BaseDbHelper
+    {
+        /// <summary>A chart date kept as text (yyyyMMdd, or any parseable date) as a date; MinValue when empty or not a date.</summary>
+        public static DateTime ConvertMedDate(string medDate)
+        {
+            DateTime d;
+            if (string.IsNullOrWhiteSpace(medDate))
+                return DateTime.MinValue;
+            if (DateTime.TryParseExact(medDate.Trim(), "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, out d))
+                return d;
+            return DateTime.TryParse(medDate, out d) ? d : DateTime.MinValue;
+        }
+
+        /// <summary>The local date and time.</summary>
+        public static DateTime GetLocalDateTime()
+        {
+            return DateTime.Now;
+        }
+    }
+}

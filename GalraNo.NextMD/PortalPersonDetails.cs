@@ -1,0 +1,109 @@
+using System;
+using System.Collections.Generic;
+
+namespace GalraNo.GaldaRel.Guardian
+{
+    /// <summary>A postal address of a portal person.</summary>
+    [Serializable]
+    public class NGWebPersonAddress : NGWebObject
+    {
+        /// <summary>What the address is for.</summary>
+        public enum AddressType
+        {
+            Unknown,
+            Home,
+            Billing,
+            Work,
+            USAddress,
+            Other
+        }
+
+        public NGWebPersonAddress()
+        {
+            PersonId = AddressLine1 = AddressLine2 = AddressLine3 = City = State = ZipCode = Country = string.Empty;
+        }
+
+        public NGWebPersonAddress(NGWebPerson person, AddressType type, string addressLine1, string addressLine2, string addressLine3,
+            string city, string state, string zipCode, string country)
+            : this()
+        {
+            PersonId = person == null ? string.Empty : person.Id;
+            Type = type;
+            AddressLine1 = addressLine1;
+            AddressLine2 = addressLine2;
+            AddressLine3 = addressLine3;
+            City = city;
+            State = state;
+            ZipCode = zipCode;
+            Country = country;
+        }
+
+        public string PersonId { get; set; }
+
+        public AddressType Type { get; set; }
+
+        public string AddressLine1 { get; set; }
+
+        public string AddressLine2 { get; set; }
+
+        public string AddressLine3 { get; set; }
+
+        public string City { get; set; }
+
+        public string State { get; set; }
+
+        public string ZipCode { get; set; }
+
+        public string Country { get; set; }
+    }
+
+    [Serializable]
+    public class NGWebPersonAddressCollection : NGWebArrayList<NGWebPersonAddress>
+    {
+    }
+
+    /// <summary>A phone number of a portal person.</summary>
+    [Serializable]
+    public class NGWebPhoneNumber : NGWebObject
+    {
+        /// <summary>What the number is for.</summary>
+        public enum PhoneType
+        {
+            Unknown,
+            Home,
+            Work,
+            Mobile,
+            Fax
+        }
+
+        public NGWebPhoneNumber()
+        {
+            PersonId = Number = Extension = Description = string.Empty;
+        }
+
+        public NGWebPhoneNumber(NGWebPerson person, string number, string extension, PhoneType type, string description)
+            : this()
+        {
+            PersonId = person == null ? string.Empty : person.Id;
+            Number = number;
+            Extension = extension;
+            Type = type;
+            Description = description;
+        }
+
+        public string PersonId { get; set; }
+
+        public string Number { get; set; }
+
+        public string Extension { get; set; }
+
+        public PhoneType Type { get; set; }
+
+        public string Description { get; set; }
+    }
+
+    [Serializable]
+    public class NGWebPhoneNumberCollection : NGWebArrayList<NGWebPhoneNumber>
+    {
+    }
+}

@@ -1,0 +1,71 @@
+Imports GalraNo.Shared.ReportLibrary
+
+Public Class ReportLibraryTests
+
+    ' A report definition is saved as XML read from its objects' members and loaded back through
+    ' the SAX reader, with this serializer as the content handler.
+    <Fact>
+    Public Sub ColumnSurvivesXmlRoundTrip()
+        Dim source As Object = New ZALRONIXColumn With {
+            .TableName = "person",
+            .ColumnName = "last_name",
+            .DataType = ZALRONIXColumn.FieldType.Text_Field}
+        Dim xml As String = New ZENREROXmlSerializer().SerializeObject(source)
+
+        Dim target As Object = New ZALRONIXColumn()
+        Assert.True(New ZENREROXmlSerializer().Deserialize(target, xml))
+
+        Dim column As ZALRONIXColumn = DirectCast(target, ZALRONIXColumn)
+        Assert.Equal("person", column.TableName)
+        Assert.Equal("last_name", column.ColumnName)
+        Assert.Equal(ZALRONIXColumn.FieldType.Text_Field, column.DataType)
+    End Sub
+
+    ' The filter's WHERE comes from what was picked on a column: the operator and the value,
+    ' quoted for text.
+    <Fact>
+    Public Sub PickedTextFilterGivesWhere()
+        Dim column As New ZALRONIXColumn With {
+            .ColumnName = "last_name",
+            .DataType = ZALRONIXColumn.FieldType.Text_Field,
+            .FieldFilter_Renamed = ZALRONIXColumn.FieldFilter.Equals_Filter,
+            .FieldValue = "O'Neil"}
+        Assert.Equal("last_name = 'O''Neil'", column.SQLWhere())
+        Assert.Equal(" ltrim(rtrim(person.last_name)) = 'O''Neil'", column.SQLWhere("person"))
+
+        column.FieldFilter_Renamed = ZALRONIXColumn.FieldFilter.None_Filter
+        Assert.Equal("", column.SQLWhere())
+    End Sub
+
+    ' The report's definition text words each picked filter code.
+    <Fact>
+    Public Sub FilterCodesWordAsOperators()
+        Dim report As New ZALRONIXReport()
+        Assert.Equal("=", report.ColumnFilterExp(ZALRONIXColumn.FieldFilter.Equals_Filter))
+        Assert.Equal("<>", report.ColumnFilterExp(ZALRONIXColumn.FieldFilter.NotEquals_Filter))
+        Assert.Equal("NOT IN", report.ColumnFilterExp(ZALRONIXColumn.FieldFilter.NOT_IN_Filter))
+        Assert.Null(report.ColumnFilterExp(ZALRONIXColumn.FieldFilter.None_Filter))
+    End Sub
+
+    ' The filter screen opens only once the host has handed over its EPM objects; without them it
+    ' says so and shows nothing else.
+    <Fact>
+    Public Sub FilterWithoutHostObjectsRefusesToOpen()
+        Dim seen As New List(Of String)
+        UiDriver.Run(Of Boolean)(
+            Function()
+                Dim filter As New ZALRONIXReportFilter()
+                filter.Go()
+                Return True
+            End Function,
+            Sub(form As Form)
+                ' Mono's message box draws its text itself; the text is read from its field.
+                Dim text = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                seen.Add(form.GetType().Name & ":" & If(text IsNot Nothing, CStr(text.GetValue(form)), form.Text))
+                form.Close()
+            End Sub)
+        Assert.Single(seen)
+        Assert.Contains("This screen has received incorrect parameters!", seen(0))
+    End Sub
+
+End Class

@@ -1,0 +1,83 @@
+Imports GalraNo.Epm.Components.Reports.Addendum
+Imports GalraNo.Epm.Components.Reports.Columns
+Imports GalraNo.Epm.Components.Reports.Filter
+Imports GalraNo.Epm.Components.Reports.FilterFields
+Imports GalraNo.Epm.Components.Reports.Properties
+Imports GalraNo.Epm.Components.Reports.TempTables
+
+' The report filter object (229) as the report designer (010) drives it: it gets the report's
+' parts, Go runs the filter dialog (or, without DisplayFilter, its OK path silently), and the
+' edited parts are read back. Under Mono the dialog's load stops at the tab control, whose tab
+' switch calls user32's LockWindowUpdate; the tests go up to that point.
+Public Class ReportFilterTests
+
+    Private Shared Function NewFilter(ByVal oMisc As GalraNo.Epm.Components.Misc.MITAREXMisc,
+                                      ByVal oSecurity As GalraNo.Epm.Components.Security.MITAREXSecurity) As MITAREXReportFilter
+        Dim oODBC As New GalraNo.Epm.Components.Odbc.NGEPMCDB()
+        Return New MITAREXReportFilter(oMisc, oODBC, oODBC,
+                                       New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(),
+                                       New GalraNo.Epm.Components.EventSettings.MITAREXEventSettings(),
+                                       oSecurity)
+    End Function
+
+    ' Addenda: the lines handed in are the lines GetAddendum gives back, text and position.
+    <Fact>
+    Public Sub AddendaComeBackAsHandedIn()
+        Dim oFilter = NewFilter(New GalraNo.Epm.Components.Misc.MITAREXMisc(), New GalraNo.Epm.Components.Security.MITAREXSecurity())
+        Dim acIn(2) As MITAREXRptAddendum
+        acIn(1) = New MITAREXRptAddendum With {.TextInfo = "Prepared for audit", .Position = 2}
+        acIn(2) = New MITAREXRptAddendum With {.TextInfo = "Page totals only", .Position = 1}
+        oFilter.ReportAddendum(acIn)
+        Dim acOut() As MITAREXRptAddendum = Nothing
+        oFilter.GetAddendum(acOut)
+        Assert.Equal(2, UBound(acOut))
+        Assert.Equal("Prepared for audit", acOut(1).TextInfo)
+        Assert.Equal(CByte(2), acOut(1).Position)
+        Assert.Equal("Page totals only", acOut(2).TextInfo)
+    End Sub
+
+    ' Column order: with no reordering done in the dialog, the caller's columns stay as they were.
+    <Fact>
+    Public Sub ColumnsStayWhenNothingWasReordered()
+        Dim oFilter = NewFilter(New GalraNo.Epm.Components.Misc.MITAREXMisc(), New GalraNo.Epm.Components.Security.MITAREXSecurity())
+        Dim acCols(1) As MITAREXReportColumns
+        acCols(1) = New MITAREXReportColumns()
+        oFilter.ReportColumns(acCols)
+        Dim acBack() As MITAREXReportColumns = acCols
+        oFilter.ReorderedReportColumns(acBack)
+        Assert.Same(acCols, acBack)
+        Assert.Same(acCols(1), acBack(1))
+    End Sub
+
+    ' Report-server run (batch login, silent, no dialog): Go loads the report's columns, totals and
+    ' filter tables into the form, then stops at the tab control's Windows call; in silent mode
+    ' the failure comes back to the caller instead of a message box.
+    <Fact>
+    Public Sub SilentRunStopsAtTheTabControlAndRaises()
+        Dim oMisc As New GalraNo.Epm.Components.Misc.MITAREXMisc()
+        oMisc.SilentMode = True
+        Dim oSecurity As New GalraNo.Epm.Components.Security.MITAREXSecurity()
+        oSecurity.LoginForBBP("0001", "Practice", "0001", "Enterprise", "")
+        Dim oFilter = NewFilter(oMisc, oSecurity)
+        oFilter.ReportProperties = New MITAREXRptProperties With {.ReportName = "Charges"}
+        Dim acCols(1) As MITAREXReportColumns
+        acCols(1) = New MITAREXReportColumns()
+        oFilter.ReportColumns(acCols)
+        Dim acTbls(0) As BelraVo
+        oFilter.ReportTempTables(acTbls)
+        Dim acFlds(0) As MITAREXRptFilterFields
+        oFilter.ReportFilterFields(acFlds)
+        oFilter.DisplayFilter = False
+        oFilter.ReportCallBack = True
+        Dim ex = Assert.Throws(Of Exception)(Sub() UiDriver.Run(Function()
+                                                                    oFilter.Go()
+                                                                    Return True
+                                                                End Function,
+                                                                Sub(form) form.Close()))
+        Assert.IsType(Of NullReferenceException)(ex.InnerException)
+        ' The flags Go hands the form before its load are in place; nothing was taken as run.
+        Assert.True(oFilter.ReportCallBack)
+        Assert.Null(oFilter.ReportFiltersUsed)
+    End Sub
+
+End Class
