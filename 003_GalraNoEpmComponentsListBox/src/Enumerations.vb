@@ -52,6 +52,10 @@ Public Enum ColumnStylesEx
     ' no clicks. No bit above stands for them and ColumnStyle does not act on these bits.
     LBS_HIDE = &H10000
     NGNoClick = &H20000
+    ' Sort styles the encounter payer's encounter list (139) sets on its number, balance and age
+    ' columns; no bit above stands for them and ColumnStyle does not act on these bits.
+    AutoSort = &H40000
+    NumericSort = &H80000
 End Enum
 
 ''' <summary>

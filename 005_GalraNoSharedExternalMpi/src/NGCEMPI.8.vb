@@ -674,6 +674,14 @@ Partial Public Class NGCEMPI
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' The MRN the index returned for the chosen person (SelectedIndex), for the person screen
+    ''' (094) when the index, not this system, numbers the chart. Position 0 gives an empty MRN.
+    ''' </summary>
+    Public Function GenerateMRN() As String
+        Return ReturnMRN(miSelectedIndex)
+    End Function
+
     Private Sub FindPatients(ByVal sLastName As String, ByVal sFirstName As String, ByVal sSex As String, ByVal sExternalID As String, ByVal sInternalID As String)
         Dim cEMPIService As New PatientServicesProxy
         Dim filter As New PatientFilter

@@ -438,6 +438,15 @@ Partial Public Class NGCEMPI
         ngWoodside = 9412
         PatientFile = 9413
     End Enum
+
+    ''' <summary>
+    ''' The person lookup's (094) starting EMPI status. Its statuses are those of EMPIReturnTypes
+    ''' (0 cancel, 1 match, 2 no match, 3 ignore); the person screen likewise starts its own at 1,
+    ''' and any value but 0 lets the person editor open.
+    ''' </summary>
+    Enum ngEMPIStatus
+        EMPI_PERSON = 1
+    End Enum
     ' Constant holding the "External System ID" type for the external MPI ID
     ' No RECDEFS.cls defined value used here.
     Private Const ngIDTypeExternalID As String = "EE"

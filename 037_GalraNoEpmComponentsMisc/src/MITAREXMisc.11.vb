@@ -62,6 +62,8 @@ Public Enum ClaimTypeEnum
 	cueNGOther = 27
     ' Names the insurance screens (060 Insurance) use; no member above stands for them.
     ngClaimMSPPIP = 9801
+    ' The claim type the encounter payer (139) maps payers by; none above is plain Medicare.
+    Medicare = 13901
 End Enum
 
 ''' <summary>
@@ -470,6 +472,11 @@ Public Enum SourceApplication
 	Scheduling = 9446
 	Scheduling_Setup = 9447
 	Situator = 9448
+	' Sources the encounter payer (139) compares with; no member above stands for them.
+	CollectionsMgr = 13901
+	Publisher = 13902
+	DORVIVIA = 13903
+	[Case] = 13904
 End Enum
 
 ''' <summary>

@@ -54,4 +54,15 @@ Partial Public Class MITAREXMisc
         Return True
     End Function
 
+    ' Called by the encounter payer (139) when clipping a label fails: closes a custom message box
+    ' (NGCustomMessageBox) still open.
+    Public Sub CloseMsgBox()
+        Dim i As Integer
+        For i = System.Windows.Forms.Application.OpenForms.Count - 1 To 0 Step -1
+            If TypeOf System.Windows.Forms.Application.OpenForms(i) Is NGCustomMessageBox Then
+                System.Windows.Forms.Application.OpenForms(i).Close()
+            End If
+        Next
+    End Sub
+
 End Class

@@ -38,6 +38,14 @@ Public Class TALBETRAHelp
     Public Enum Modes
         One = 9403
     End Enum
+    ' Other versions' mode names (139 EncounterPayer): a read-only list of several items, and the
+    ' automatic mode its designer gives the lab help. Mode 0 alone keeps the title band (see Go).
+    Public Enum ControlMode
+        MultipleItemRead = 13901
+    End Enum
+    Public Enum FormModes
+        Auto = 13902
+    End Enum
     Public Sub New()
         InitializeComponent()
         SetStyle(ControlStyles.Selectable, False)

@@ -147,7 +147,7 @@ Partial Public Class NGSupportRoleInfo
                     aiSaveText(iCol) = txtBirthDate
                     iCol = iCol + 1
                     aiSaveText(iCol) = cboAddressType
-                    .set_CodeListFile(iCol, "ml_address_type")
+                    .CodeListFile(iCol) = "ml_address_type"
                     iCol = iCol + 1
                     aiSaveText(iCol) = txtAddress1
                     iCol = iCol + 1
@@ -156,17 +156,17 @@ Partial Public Class NGSupportRoleInfo
                     aiSaveText(iCol) = _txtCity_0
                     iCol = iCol + 1
                     aiSaveText(iCol) = _cboState_0
-                    .set_CodeListFile(iCol, "ct_state")
+                    .CodeListFile(iCol) = "ct_state"
                     iCol = iCol + 1
                     aiSaveText(iCol) = _txtZip_0
                     iCol = iCol + 1
                     aiSaveText(iCol) = cboRelationship
-                    .set_CodeListFile(iCol, "ct_relation")
-                    .set_CodeListFileFormat(iCol, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+                    .CodeListFile(iCol) = "ct_relation"
+                    .CodeListFileFormat(iCol) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText
                     iCol = iCol + 1
                     aiSaveText(iCol) = cboSupportRole
-                    .set_CodeListFile(iCol, "ct_support_role") ' NonEntity code list
-                    .set_CodeListFileFormat(iCol, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText)
+                    .CodeListFile(iCol) = "ct_support_role" ' NonEntity code list
+                    .CodeListFileFormat(iCol) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatText
                     iCol = iCol + 1
                     aiSaveText(iCol) = txtContactPhone(0) 'home
                     iCol = iCol + 1
@@ -217,7 +217,7 @@ Partial Public Class NGSupportRoleInfo
                     asTrans(17) = txtContactPhone(2) 'cell
                     asTrans(18) = txtContactComment(2)
 
-                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
+                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate
 
                 End With
                 gcMisc.Process(gcODBC.DBTransSingle(asTrans, cTrans, Nothing))
@@ -315,8 +315,8 @@ Partial Public Class NGSupportRoleInfo
                     asTrans(16) = txtContactComment(1)
                     asTrans(17) = txtContactPhone(2) 'cell
                     asTrans(18) = txtContactComment(2)
-                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
-                    .set_FormatCol(5, GalraNo.Epm.Components.Odbc.TransTypeFormat.STP_CT_ADDRESS_TYPE)
+                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate
+                    .FormatCol(5) = GalraNo.Epm.Components.Odbc.TransTypeFormat.STP_CT_ADDRESS_TYPE
                     .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.ngSIGTIMESTAMP_TZ
                 End With
                 gcMisc.Process(gcODBC.DBTransSingle(asTrans, cTrans, Nothing))
@@ -399,8 +399,8 @@ Partial Public Class NGSupportRoleInfo
                     asTrans(16) = txtContactComment(1)
                     asTrans(17) = txtContactPhone(2) 'cell
                     asTrans(18) = txtContactComment(2)
-                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
-                    .set_FormatCol(11, GalraNo.Epm.Components.Odbc.TransTypeFormat.STP_CT_ADDRESS_TYPE)
+                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate
+                    .FormatCol(11) = GalraNo.Epm.Components.Odbc.TransTypeFormat.STP_CT_ADDRESS_TYPE
                     .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.ngSIGTIMESTAMP_TZ
                     .GenSQL = -1
                 End With
@@ -476,7 +476,7 @@ Partial Public Class NGSupportRoleInfo
                     asTrans(16) = txtContactPhone(2) 'cell
                     asTrans(17) = txtContactComment(2)
 
-                    .set_FormatCol(4, GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate)
+                    .FormatCol(4) = GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDate
                 End With
                 gcMisc.Process(gcODBC.DBTransSingle(asTrans, cTrans, Nothing))
 

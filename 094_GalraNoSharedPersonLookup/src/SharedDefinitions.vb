@@ -137,3 +137,30 @@ Public Enum EmployerSearchMode
     ngEmployerSearchChartGuar
     ngEmployerSearchEncGuar
 End Enum
+
+''' <summary>
+''' The security note log's events as the person screen declares them (frmAMPerson.6: a list of
+''' note events and one event); the screen uses no member of either.
+''' </summary>
+Public Class ZENRERONextMDAtEventClass
+End Class
+
+Public Class ZENREROBaseEventClass
+End Class
+
+''' <summary>
+''' The status frmAMPerson.8 reads back from the chart form (frmChartDtl.Status) when a chart is
+''' created with the person. The chart form sets its Status only to 3006 (cancel) or 3011 (save),
+''' so no path sets this value and the save always goes on with the chart statement.
+''' </summary>
+Public Enum ZENREROPersonErrors
+    ngPersonHasRelatedRecords = 9401
+End Enum
+
+''' <summary>
+''' Return codes of MITAREXMisc.Process (037): -1 is success; 2627, 1 and 9 all come back as 9,
+''' the failure code a caller tests for (every other failure raises error 50000 instead).
+''' </summary>
+Public Enum DevelopmentConstants
+    ngReturnFailed = 9
+End Enum

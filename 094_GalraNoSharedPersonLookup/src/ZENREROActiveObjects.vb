@@ -57,7 +57,7 @@ Public Class ZENREROActiveObjects : Implements IEnumerable
                 ' Short and Integer keys are zero-based positions. Any other type, including Long,
                 ' is converted to a string and used as a key.
                 Select Case VarType(vKey)
-                    Case vbShort
+                    Case VariantType.Short
                         Item = mcolActiveObjects.Item(CInt(CShort(vKey)))
                     Case vbInteger
                         Item = mcolActiveObjects.Item(CInt(vKey))
@@ -74,7 +74,7 @@ Block_Exit:
             ' Failed assignments are ignored without any error.
             On Error GoTo Block_Exit
             Select Case VarType(vKey)
-                Case vbShort
+                Case VariantType.Short
                     mcolActiveObjects.Item(CInt(CShort(vKey))) = Value
                 Case vbInteger
                     mcolActiveObjects.Item(CInt(vKey)) = Value

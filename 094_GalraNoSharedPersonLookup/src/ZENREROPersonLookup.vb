@@ -26,6 +26,14 @@ Imports GalraNo.Epm.Components.WhoWhen
 ''' </summary>
 <ComClass("DA79A1F7-B28D-4bb9-829A-69AFBBC8217A", "F935718F-26B6-4d8c-93BD-8F4E2E325738", "532A6581-801E-4677-8154-97A48366F40A")>
 Public Class ZENREROPersonLookup
+    ' What the external MPI pick list (frmEMPIPersonLookupForm.Status) reports: 0 cancel, 1 match
+    ' selected, 2 no match (add), 3 ignore.
+    Private Enum ValidatorResponseStatus
+        CancelledStatus = 0
+        UpdateStatus = 1
+        SearchAddStatus = 2
+        IgnoredStatus = 3
+    End Enum
 
     ''' <summary>
     ''' This must match the first ComClass argument above.

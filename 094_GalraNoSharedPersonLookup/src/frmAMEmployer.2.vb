@@ -19,7 +19,7 @@ Partial Friend Class frmAMEmployer
     ''' Also called from FormClosing when the user answers Yes to saving.
     ''' </summary>
     Private Sub cmdOK_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles cmdOK.Click
-        If ValidateData() Then
+        If ValidateData(True) Then
             ' Saving goes ahead only when HideList returns True for the current hide state.
             If gcMisc.HideList(txtEmployer.Text, mbHideDirtyFlag, chkHide.CheckState) = True Then
                 'set mouse pointer to hourglass

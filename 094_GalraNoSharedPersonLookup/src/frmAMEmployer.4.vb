@@ -228,8 +228,8 @@ Partial Friend Class frmAMEmployer
 			Select Case iChoice
 				Case 1
 					InitPass(moForm)
-					.DisplayForm = GalraNo.Epm.Components.SystemForms.MITAREXSystemForms.DisplayMode.ngDialog
-					.Mode = CShort(GalraNo.Epm.Components.SystemForms.MITAREXSystemForms.ModificationMode.ngAdd)
+					.DisplayForm = .ModeIntLink
+					.Mode = .mmModeNew
 					.KeyID = msEmployerID
 					.AltKeyID = vbNullString
 					.SourceType = "intrf_employer_mstr"
@@ -240,7 +240,7 @@ Partial Friend Class frmAMEmployer
 					' StatusIN.
 					If Me.Mode <> EmployerModificationMode.ngChartGuarEmployer And _
 					  Me.Mode <> EmployerModificationMode.ngEncGuarEmployer Then
-						If .StatusIntLink = StatusIN Then LoadExternal()
+						If .StatusIntLink = CStr(3011) Then LoadExternal()
 					End If
 				Case 2 'Open
 					OpenExternalMstrTable()
@@ -351,8 +351,8 @@ ErrorHandler:
 		moForm = New GalraNo.Epm.Components.SystemForms.MITAREXSystemForms(gcMisc, gcODBC, gcSecurity, gcPlaybook, gcEventsSettings, gcODBC.SourceApp)
 
 		With moForm
-			.DisplayForm = GalraNo.Epm.Components.SystemForms.MITAREXSystemForms.DisplayMode.ngDialog
-			.Mode = CShort(GalraNo.Epm.Components.SystemForms.MITAREXSystemForms.ModificationMode.ngOpen)
+			.DisplayForm = .ModeIntLink
+			.Mode = .mmModeOpen
 			.KeyID = msEmployerID
 			' The selected row's column 1 picks the external ID to open, so a row must be
 			' selected.
@@ -362,7 +362,7 @@ ErrorHandler:
 			.Go()
 			If Me.Mode <> EmployerModificationMode.ngChartGuarEmployer And _
 			Me.Mode <> EmployerModificationMode.ngEncGuarEmployer Then
-				If .StatusIntLink = StatusIN Then LoadExternal()
+				If .StatusIntLink = CStr(3011) Then LoadExternal()
 			End If
 		End With
 		moForm = Nothing

@@ -407,7 +407,7 @@ Err_:
 				Me.Close()
 			End If
 		End With
-		gcPlaybook.MMStatusMsg()
+		gcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.mmStatusReady)
 		Cursor.Current = Cursors.Default
 	End Sub
 	
@@ -446,16 +446,16 @@ Err_:
 			Call OpenInsList(msEmployerID, txtEmployer.Text)
 		ElseIf meMode = EmployerModificationMode.ngAddEmployer And msEmployerID = vbNullString Then 
 			With gcInsuranceMaint
-				.Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsSelect
-				.InsListMode = ZENREROInsurance.InsurancePersonEmployer.ngInsCoveredParties
+				.Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceInsList
+				.InsListMode = ZENREROInsurance.InsurancePersonEmployer.ngInsurancePersonEmployerModeEmployer
 				.EmpID = msEmployerID
 				.EmpName = txtEmployer.Text
 				.Go()
 			End With
 		Else
 			With gcInsuranceMaint
-				.Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsSelect
-				.InsListMode = ZENREROInsurance.InsurancePersonEmployer.ngInsCoveredParties
+				.Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceInsList
+				.InsListMode = ZENREROInsurance.InsurancePersonEmployer.ngInsurancePersonEmployerModeEmployer
 				.EmpID = msEmployerID
 				.EmpName = txtEmployer.Text
 				.Go()

@@ -91,7 +91,7 @@ Partial Friend Class frmAMPerson
                 .PersonID = msPersonID
                 .ImageID1 = msImageID
                 .ImageFile1 = msImage
-                .ScanningMode = ScanningModes.ngPatientPicture
+                .ScanningMode = ScanningModes.ngModePatientPicture
 
                 ' Only a stored image id with no picture now on the form means deletion. Every
                 ' other case, including a new or unchanged picture, goes through

@@ -38,9 +38,9 @@ Partial Friend Class frmAMPerson
                 ' Single quotes are doubled so each value stays inside its SQL string literal; the
                 ' update touches only this practice and person.
                 .Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and person_id = '" & Replace(msPersonID, "'", "''") & "'"
-                .Signature = Type_Signature
-                .FormatCol(1) = Type_Text
-                .FormatCol(2) = Type_text
+                .Signature = SignatureFormat.Signature
+                .FormatCol(1) = TransTypeFormat.mmFormatText
+                .FormatCol(2) = TransTypeFormat.mmFormatText
                 .Vars(1) = lTzRefId
             End With
             ' moTrans entries map by position to Columns, so the status combo must come first and
@@ -61,9 +61,9 @@ Partial Friend Class frmAMPerson
                 .Vars(3) = lTzRefId
                 .Vars(4) = lTzRefId
 
-                .FormatCol(1) = Type_Text
-                .FormatCol(2) = Type_text
-                .Signature = Type_NoSignature
+                .FormatCol(1) = TransTypeFormat.mmFormatText
+                .FormatCol(2) = TransTypeFormat.mmFormatText
+                .Signature = SignatureFormat.mmSigNone
             End With
             moTrans(1) = cboPatientStatus
             moTrans(2) = cboStatusChngReason

@@ -241,7 +241,7 @@ Partial Class frmAMPerson
                             moTrans(1) = cboRace
                         End If
                         .CodeListFile(1) = "ml_race"
-                        .CodeListFileFormat(1) = DBQueryToSkip
+                        .CodeListFileFormat(1) = GalraNo.Epm.Components.Odbc.TransTypeFormat.DBQueryToSkip
                     End With
 
                     iAnswer = gcMisc.Process(gcODBC.DBLoadArray(mcTrans, asRaceData, iNumCols, lRows, Nothing))
@@ -305,7 +305,7 @@ Partial Class frmAMPerson
                             moTrans(1) = cboRace
                         End If
                         .CodeListFile(1) = "ml_race"
-                        .CodeListFileFormat(1) = DBQueryToSkip
+                        .CodeListFileFormat(1) = GalraNo.Epm.Components.Odbc.TransTypeFormat.DBQueryToSkip
                     End With
 
 
@@ -359,7 +359,7 @@ Partial Class frmAMPerson
                         moTrans(1) = cboRace
                     End If
                     .CodeListFile(1) = "ml_race"
-                    .CodeListFileFormat(1) = DBQueryToSkip
+                    .CodeListFileFormat(1) = GalraNo.Epm.Components.Odbc.TransTypeFormat.DBQueryToSkip
                 End With
 
                 ' Unlike the branches above, this query fills the member fields miNumCols and
@@ -453,7 +453,7 @@ Partial Class frmAMPerson
             .Table = "patient_status"
             .Columns = "patient_status_rsn_chng_id"
             moTrans(1) = cboStatusChngReason
-            .FormatCol(1) = DBTypePCodeCombo
+            .FormatCol(1) = GalraNo.Epm.Components.Odbc.TransTypeFormat.DBTypePCodeCombo
             .CodeListFile(1) = "ml_pat_status_chng_reason"
 
 
@@ -491,7 +491,7 @@ Partial Class frmAMPerson
             ' shorter than its panel.
             Call .SetBounds(1, 1, Me.igPicPanel.Width - 2, Me.igPicPanel.Height - 2)
             .Display = New ImageGear.Display.ImGearPageDisplay
-            .Display.Layout.FitMode = ImageGear.Display.ImGearFitModes.BothCenter
+            .Display.Layout.FitMode = ImageGear.Display.ImGearFitModes.FIT_TO_DEVICE
             ' Copying the Control system colour makes the empty display area match the form
             ' background.
             .Display.Background.Color.Red = System.Drawing.SystemColors.Control.R

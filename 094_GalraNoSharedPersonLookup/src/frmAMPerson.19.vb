@@ -34,9 +34,9 @@ Partial Friend Class frmAMPerson
             .AddItem("&Open...", 0, True, lstPatProv.ListIndex > -1 And gcSecurity.CheckModuleUpdateAccess(PermPosModule.PatientsProviders))
             .AddItem("&Delete", 0, True, lstPatProv.ListIndex > -1 And gcSecurity.CheckModuleDeleteAccess(PermPosModule.PatientsProviders))
             If oCaller Is Nothing Then
-                iQuery = .PopupMenu(Popupmenutype:=2)
+                iQuery = .PopupMenu()
             Else
-                iQuery = .PopupMenu(Popupmenutype:=2, oControl:=oCaller)
+                iQuery = .PopupMenu(oControl:=oCaller)
             End If
         End With
         oPatProvMenu.Destroy()
@@ -216,9 +216,9 @@ ErrorHandler:
             .AddItem("&Delete", 0, True, ((iPatStatusDesigRow > -1) And iResult > 0))
 
             If oCaller Is Nothing Then
-                iQuery = .PopupMenu(Popupmenutype:=2)
+                iQuery = .PopupMenu()
             Else
-                iQuery = .PopupMenu(Popupmenutype:=2, oControl:=oCaller)
+                iQuery = .PopupMenu(oControl:=oCaller)
             End If
         End With
         oPatStatusDesignationMenu.Destroy()
@@ -446,7 +446,7 @@ ErrorHandler:
         '' open external link
         Dim oLocalSysForms As New MITAREXSystemForms(gcMisc, gcODBC, gcSecurity, gcPlaybook, gcEventsSettings, gcODBC.SourceApp)
         With oLocalSysForms
-            .DisplayForm = .ModePersonExtLink
+            .DisplayForm = .ModeIntLink
             .Mode = .mmModeOpen
             .KeyID = msPersonID
             ' Column 2 of the selected external row becomes AltKeyID and column 1 becomes

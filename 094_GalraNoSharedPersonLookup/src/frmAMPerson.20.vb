@@ -53,10 +53,10 @@ Partial Friend Class frmAMPerson
 
         ' The logged label follows the configured caption for this field, and each call reads
         ' the preference again.
-        CheckPHIFieldForChange(masPHIOriginalValues(30), cboRace.Text, gcODBC.GetEnterprisePref(gePreferences.Race, False) & " Changed", False)
-        CheckPHIFieldForChange(masPHIOriginalValues(32), cboLang.Text, gcODBC.GetEnterprisePref(gePreferences.FirstLanguage, False) & " Changed", False)
-        CheckPHIFieldForChange(masPHIOriginalValues(33), cboReligion.Text, gcODBC.GetEnterprisePref(gePreferences.Religion, False) & " Changed", False)
-        CheckPHIFieldForChange(masPHIOriginalValues(34), cboChurch.Text, gcODBC.GetEnterprisePref(gePreferences.Church, False) & " Changed", False)
+        CheckPHIFieldForChange(masPHIOriginalValues(30), cboRace.Text, gcODBC.GetEnterprisePref(GalraNo.Epm.Components.App.EnterprisePreferenceKeyID.Race, False) & " Changed", False)
+        CheckPHIFieldForChange(masPHIOriginalValues(32), cboLang.Text, gcODBC.GetEnterprisePref(GalraNo.Epm.Components.App.EnterprisePreferenceKeyID.FirstLanguage, False) & " Changed", False)
+        CheckPHIFieldForChange(masPHIOriginalValues(33), cboReligion.Text, gcODBC.GetEnterprisePref(GalraNo.Epm.Components.App.EnterprisePreferenceKeyID.Religion, False) & " Changed", False)
+        CheckPHIFieldForChange(masPHIOriginalValues(34), cboChurch.Text, gcODBC.GetEnterprisePref(GalraNo.Epm.Components.App.EnterprisePreferenceKeyID.Church, False) & " Changed", False)
         CheckPHIFieldForChange(masPHIOriginalValues(48), cboEthnicity.Text, "Ethnicity Changed", False)
         CheckPHIFieldForChange(masPHIOriginalValues(31), txtPCP.Text, "Primary Care Provider Changed", False)
         'Primary Dental Provider
@@ -97,7 +97,7 @@ Partial Friend Class frmAMPerson
         CheckPHIFieldForChange(masPHIOriginalValues(73), txtContactPhone(4).Text, "Cell Phone Changed", False)
 
         'Begin DC UDS
-        If CBool(gcODBC.GetEnterprisePref(gePreferences.EnableDataCollectionFunctionality, False)) Then
+        If CBool(gcODBC.GetEnterprisePref(GalraNo.Epm.Components.App.EnterprisePreferenceKeyID.EnableDataCollectionFunctionality, False)) Then
             ' These checks run only while data collection is enabled. When it is off, slots 51
             ' to 66 are never compared, even if originals were saved. A preference value CBool
             ' cannot convert raises an error, which skips everything after it.

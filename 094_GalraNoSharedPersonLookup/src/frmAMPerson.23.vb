@@ -58,7 +58,7 @@ Partial Friend Class frmAMPerson
             .TransTables = "provider_mstr"
             .TransWhereBase = " where provider_type_pcp_ind = 'Y' and " & "(delete_ind is null or delete_ind <> 'Y') "
             .TransColumns = "provider_id,description, address_line_1, address_line_2,city,state,zip,country_id"
-            .TransFormat(3, 63)
+            .TransFormat(3) = 63
             .TransMaxRecords = 30
             .SearchColumn = 1
             .Columns = 3
@@ -97,7 +97,7 @@ Partial Friend Class frmAMPerson
             ' primary care search above.
             .TransWhereBase = " where provider_type_pcp_ind = 'Y' and " & "(delete_ind is null or delete_ind <> 'Y') "
             .TransColumns = "provider_id,description, address_line_1, address_line_2,city,state,zip,country_id"
-            .TransFormat(3, 63)
+            .TransFormat(3) = 63
             .TransMaxRecords = 30
             .SearchColumn = 1
             .Columns = 3
@@ -539,7 +539,7 @@ Partial Friend Class frmAMPerson
             ' The column order has to stay id first, then name, because ColumnWidth(0) hides the
             ' id and SearchColumn 1 searches the name.
             .TransColumns = "payer_id,payer_name,address_line_1,address_line_2,city,state,zip,country_id"
-            .TransFormat(3, 63)
+            .TransFormat(3) = 63
             .TransMaxRecords = 100
             .SearchColumn = 1
             .Columns = 3

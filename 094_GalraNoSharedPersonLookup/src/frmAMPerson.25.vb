@@ -10,6 +10,16 @@ Imports GalraNo.Shared.ExternalMpi
 
 Partial Friend Class frmAMPerson
     Inherits NGEPMBaseForm
+    ''' <summary>
+    ''' An enterprise preference read as a Boolean (CBool); a value CBool cannot convert reads as False.
+    ''' </summary>
+    Private Function gbEnterprisePrefDBooleanSafe(ByVal ePref As EnterprisePreferenceKeyID) As Boolean
+        Try
+            Return CBool(gcODBC.GetEnterprisePref(ePref, False))
+        Catch ex As InvalidCastException
+            Return False
+        End Try
+    End Function
 
     ''' <summary>
     ''' Builds the mandatory field and label lists for the current meMode, runs the shared form
@@ -223,7 +233,7 @@ Partial Friend Class frmAMPerson
                 ' In the patient modes this preference both renames the caption and decides
                 ' whether the SSN is required. The caption is reset in the Else branch, so turning
                 ' the preference off restores "Social Security" on the next call.
-                If GetPracticePref(PreferenceKeyID.SSN_IS_PERNO) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.SSN_IS_PERNO) Then
                     If geSource = SourceApplication.DrWhocares Then
                         lblLabel(4).Text = "SSN"
                         ' Under the DrWhocares source only the label slot is filled; field slot 20
@@ -242,39 +252,39 @@ Partial Friend Class frmAMPerson
 
                 '------------------------------
                 '--- Pass Contact info that is selected as Mandatory
-                If GetPracticePref(PreferenceKeyID.DFT_HOME_PHONE) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.DFT_HOME_PHONE) Then
                     ' In the patient modes the contact preferences apply whatever the patient
                     ' context. The person modes further down add an mbPatient test to each of
                     ' them.
                     saMandatoryFields(21) = txtContactPhone(1)
                     saMandatoryLabels(21) = cmdContact(1)
                 End If
-                If GetPracticePref(PreferenceKeyID.WORK_CONTACT_NUM) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.WORK_CONTACT_NUM) Then
                     saMandatoryFields(22) = txtPCP
                     saMandatoryLabels(22) = lblLabel(21)
                 End If
-                If GetPracticePref(PreferenceKeyID.DFT_MOBILE_PHONE) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.DFT_MOBILE_PHONE) Then
                     saMandatoryFields(23) = txtContactPhone(0)
                     saMandatoryLabels(23) = cmdContact(0)
                 End If
-                If GetPracticePref(PreferenceKeyID.MANDATORY_MAIL_DELIVERY_PHONE) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_MAIL_DELIVERY_PHONE) Then
                     saMandatoryFields(72) = txtContactPhone(2)
                     saMandatoryLabels(72) = cmdContact(2)
                 End If
-                If GetPracticePref(PreferenceKeyID.MANDATORY_ADDTTIONAL_PHONE) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_ADDTTIONAL_PHONE) Then
                     ' The phone and button arrays are not index-aligned past 3: phone 4 pairs with
                     ' button 5, and the additional email below pairs with button 4. Keep this
                     ' pairing, or the wrong button is bolded.
                     saMandatoryFields(73) = txtContactPhone(4)
                     saMandatoryLabels(73) = cmdContact(5)
                 End If
-                If GetPracticePref(PreferenceKeyID.MANDATORY_ADDITIONAL_EMAIL) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_ADDITIONAL_EMAIL) Then
                     ' The same email text box can also fill slot 24 under the DrWhocares source.
                     ' The two slots are filled independently.
                     saMandatoryFields(74) = txtContactEmail
                     saMandatoryLabels(74) = cmdContact(4)
                 End If
-                If GetPracticePref(PreferenceKeyID.MANDATORY_BILLING_PHONE) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_BILLING_PHONE) Then
                     saMandatoryFields(75) = txtContactPhone(3)
                     saMandatoryLabels(75) = cmdContact(3)
                 End If
@@ -356,7 +366,7 @@ Partial Friend Class frmAMPerson
                     bZip_valid = True
                 End If
 
-                If GetPracticePref(PreferenceKeyID.STANDARD_FAX_FORMAT) And GetPracticePref(PreferenceKeyID.MANDATORY_FAX_FORMAT) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.STANDARD_FAX_FORMAT) And gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_FAX_FORMAT) Then
                     ' Both practice preferences must be on for the contact-preference combo to be
                     ' required.
                     saMandatoryFields(35) = cboContactPref
@@ -684,35 +694,35 @@ Partial Friend Class frmAMPerson
 
                 '------------------------------
                 '--- Pass Contact info that is selected as Mandatory
-                If GetPracticePref(PreferenceKeyID.DFT_HOME_PHONE) And mbPatient Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.DFT_HOME_PHONE) And mbPatient Then
                     ' In the person modes each contact preference applies only when the person is
                     ' the patient.
                     saMandatoryFields(28) = txtContactPhone(1)
                     saMandatoryLabels(28) = cmdContact(1)
                 End If
-                If GetPracticePref(PreferenceKeyID.DFT_MOBILE_PHONE) And mbPatient Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.DFT_MOBILE_PHONE) And mbPatient Then
                     saMandatoryFields(29) = txtContactPhone(0)
                     saMandatoryLabels(29) = cmdContact(0)
                 End If
-                If GetPracticePref(PreferenceKeyID.MANDATORY_MAIL_DELIVERY_PHONE) And mbPatient Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_MAIL_DELIVERY_PHONE) And mbPatient Then
                     saMandatoryFields(72) = txtContactPhone(2)
                     saMandatoryLabels(72) = cmdContact(2)
                 End If
-                If GetPracticePref(PreferenceKeyID.MANDATORY_ADDTTIONAL_PHONE) And mbPatient Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_ADDTTIONAL_PHONE) And mbPatient Then
                     saMandatoryFields(73) = txtContactPhone(4)
                     saMandatoryLabels(73) = cmdContact(5)
                 End If
-                If GetPracticePref(PreferenceKeyID.MANDATORY_ADDITIONAL_EMAIL) And mbPatient Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_ADDITIONAL_EMAIL) And mbPatient Then
                     saMandatoryFields(74) = txtContactEmail
                     saMandatoryLabels(74) = cmdContact(4)
                 End If
-                If GetPracticePref(PreferenceKeyID.MANDATORY_BILLING_PHONE) And mbPatient Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_BILLING_PHONE) And mbPatient Then
                     saMandatoryFields(75) = txtContactPhone(3)
                     saMandatoryLabels(75) = cmdContact(3)
                 End If
                 '------------------------------
 
-                If GetPracticePref(PreferenceKeyID.STANDARD_FAX_FORMAT) And GetPracticePref(PreferenceKeyID.MANDATORY_FAX_FORMAT) And mbPatient Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.STANDARD_FAX_FORMAT) And gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_FAX_FORMAT) And mbPatient Then
                     ' All three must hold: the standard fax format, the mandatory fax format, and
                     ' the person being the patient.
                     saMandatoryFields(30) = cboContactPref
@@ -1386,7 +1396,7 @@ Partial Friend Class frmAMPerson
                     saMandatoryLabels(70) = lblLabel(44)
                 End If
 
-                If GetPracticePref(PreferenceKeyID.MANDATORY_BIRTHDATE_ADDPERSON) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_BIRTHDATE_ADDPERSON) Then
                     ' With the preference on, the birth date goes in as a normal field and label
                     ' pair in slot 3.
                     saMandatoryFields(3) = txtBirthDate
@@ -1399,7 +1409,7 @@ Partial Friend Class frmAMPerson
                     End If
                 End If
 
-                If GetPracticePref(PreferenceKeyID.MANDATORY_SSN_ADDPERSON) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_SSN_ADDPERSON) Then
                     saMandatoryFields(4) = txtSSN
                     ' The SSN caption switches with the preference, as in the patient modes, and
                     ' is reset in the Else branch on every call.
@@ -1411,28 +1421,28 @@ Partial Friend Class frmAMPerson
 
                 '------------------------------
                 '--- Pass Contact info that is selected as Mandatory
-                If GetPracticePref(PreferenceKeyID.MANDATORY_HOME_PHONE) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_HOME_PHONE) Then
                     ' This mode uses the MANDATORY_* phone preferences rather than the DFT_* ones
                     ' read in the patient modes.
                     saMandatoryFields(21) = txtContactPhone(1)
                     saMandatoryLabels(21) = cmdContact(1)
                 End If
 
-                If GetPracticePref(PreferenceKeyID.MANDATORY_PRIMARY_CARE_PRVDR) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_PRIMARY_CARE_PRVDR) Then
                     ' Slot 6 takes txtPCP under the primary-care-provider preference; the other
                     ' modes fill txtPCP from WORK_CONTACT_NUM.
                     saMandatoryFields(6) = txtPCP
                     saMandatoryLabels(6) = lblLabel(21)
                 End If
-                If GetPracticePref(PreferenceKeyID.MANDATORY_CELL_PHONE) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_CELL_PHONE) Then
                     saMandatoryFields(23) = txtContactPhone(0)
                     saMandatoryLabels(23) = cmdContact(0)
                 End If
 
                 'Added code for PVCS 499184.
-                If GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_RACE) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_RACE_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_RACE) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_RACE_2) Then
 
-                    If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_RACE_LABEL) <> Nothing Then
+                    If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_RACE_LABEL) <> Nothing Then
                         ' Each of race, language, religion and church needs its enterprise or
                         ' practice preference plus a configured label before it is required.
                         saMandatoryFields(8) = cboRace
@@ -1440,48 +1450,48 @@ Partial Friend Class frmAMPerson
                         bRace_lang_rel_und = True
                     End If
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_LANG) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_LANG_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_LANG) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_LANG_2) Then
 
-                    If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_LANG_LABEL) <> Nothing Then
+                    If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_LANG_LABEL) <> Nothing Then
                         saMandatoryFields(9) = cboLang
                         saMandatoryLabels(9) = lblLabel(31)
                         bRace_lang_rel_und = True
                     End If
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_RELIG) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_RELIG_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_RELIG) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_RELIG_2) Then
 
-                    If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_RELIGI_LABEL) <> Nothing Then
+                    If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_RELIGI_LABEL) <> Nothing Then
                         saMandatoryFields(10) = cboReligion
                         saMandatoryLabels(10) = lblLabel(18)
                         bRace_lang_rel_und = True
                     End If
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_CHURCH) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_CHURCH_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_CHURCH) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_CHURCH_2) Then
 
-                    If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_CHURCH_LABEL) <> Nothing Then
+                    If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_CHURCH_LABEL) <> Nothing Then
                         saMandatoryFields(11) = cboChurch
                         saMandatoryLabels(11) = lblLabel(19)
                         bRace_lang_rel_und = True
                     End If
                 End If
 
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD1_FLD) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD1_FLD_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD1_FLD) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD1_FLD_2) Then
                     saMandatoryFields(12) = cboUDS(0)
                     saMandatoryLabels(12) = lblUD(16)
                     bZip_valid = True
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD2_FLD) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD2_FLD_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD2_FLD) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD2_FLD_2) Then
                     saMandatoryFields(13) = cboUDS(1)
                     saMandatoryLabels(13) = lblUD(17)
                     bZip_valid = True
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD3_FLD) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD3_FLD_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD3_FLD) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD3_FLD_2) Then
                     saMandatoryFields(14) = cboUDS(2)
                     saMandatoryLabels(14) = lblUD(18)
                     bZip_valid = True
 
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD4_FLD) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD4_FLD_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD4_FLD) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD4_FLD_2) Then
 
                     ' Unlike the other modes, this one has no Self Pay exemption for txtSearchUDS.
                     saMandatoryFields(15) = txtSearchUDS
@@ -1489,14 +1499,14 @@ Partial Friend Class frmAMPerson
                     bZip_valid = True
 
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_STATE_LICENSE_1) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_STATE_LICENSE_1_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_STATE_LICENSE_1) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_STATE_LICENSE_1_2) Then
 
                     saMandatoryFields(16) = cboUDS(3)
                     saMandatoryLabels(16) = lblUD(10)
                     bZip_valid = True
 
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_STATE_LICENSE_2) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_STATE_LICENSE_2_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_STATE_LICENSE_2) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_STATE_LICENSE_2_2) Then
 
                     saMandatoryFields(17) = cboUDS(4)
                     saMandatoryLabels(17) = lblUD(11)
@@ -1504,14 +1514,14 @@ Partial Friend Class frmAMPerson
 
                 End If
 
-                If GetPracticePref(PreferenceKeyID.MANDATORY_FAX_FORMAT) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_FAX_FORMAT) Then
                     ' Only the mandatory fax-format preference is read here. The standard
                     ' fax-format preference used in other modes is not required.
                     saMandatoryFields(18) = cboContactPref
                     saMandatoryLabels(18) = lblLabel(47)
                 End If
 
-                If GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_RACE) And GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD5_FLD) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_RACE) And gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_MANDATORY_UD5_FLD) Then
                     ' The UD5 combo needs both the enterprise race setting and the enterprise UD5
                     ' field preference.
                     saMandatoryFields(19) = cboUDS(5)
@@ -1519,43 +1529,43 @@ Partial Friend Class frmAMPerson
                     bZip_valid = True
                 End If
                 'Insert validation for single Ethnicity
-                If GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_RACE) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.USE_MANDATORY_RACE) Then
                     ' The UD6 lookup and verbose preferences are read through GetEnterprisePref
                     ' here, while the other modes use gbEnterprisePrefDBooleanSafe.
-                    If GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD6_LOOKUP) Then
+                    If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD6_LOOKUP) Then
                         saMandatoryFields(20) = cboEthnicity
                         saMandatoryLabels(20) = lblLabel(58)
                         bRace_lang_rel_und = True
-                    ElseIf GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD6_VERBOSE) Then
+                    ElseIf gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD6_VERBOSE) Then
                         saMandatoryFields(20) = cboUDS(6)
                         saMandatoryLabels(20) = lblUD(21)
                         bZip_valid = True
                     End If
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_MANDATORY_UD7_FLD) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD7_FLD_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_MANDATORY_UD7_FLD) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD7_FLD_2) Then
                     saMandatoryFields(21) = cboUDS(7)
                     saMandatoryLabels(21) = lblUD(22)
                     bZip_valid = True
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_MANDATORY_UD8_FLD) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD8_FLD_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_MANDATORY_UD8_FLD) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD8_FLD_2) Then
                     saMandatoryFields(22) = cboUDS(8)
                     saMandatoryLabels(22) = lblUD(23)
                     bZip_valid = True
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_MANDATORY_UD9_FLD) Or GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD9_FLD_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_MANDATORY_UD9_FLD) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_MANDATORY_UD9_FLD_2) Then
                     saMandatoryFields(23) = cboUDS(9)
                     saMandatoryLabels(23) = lblUD(24)
                     bZip_valid = True
                 End If
 
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_COMM_CODE_MANDATORY) Or GetPracticePref(PreferenceKeyID.PSN_ADD_COMM_CODE_MANDATORY_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_COMM_CODE_MANDATORY) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_COMM_CODE_MANDATORY_2) Then
                     saMandatoryFields(24) = cboCommCode
                     saMandatoryLabels(24) = lblCommCode
 
                 End If
 
                 'Added code for Head of the Household.
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_HOH_MANDATORY) Or GetPracticePref(PreferenceKeyID.PSN_ADD_HOH_MANDATORY_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_HOH_MANDATORY) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_HOH_MANDATORY_2) Then
                     If (mbChartBtnClicked And Not mbChartExists) Or mbChartExists Then
                         ' Same rule as in the patient modes: the head-of-household name is
                         ' required only once a chart exists or the chart button was pressed.
@@ -1567,24 +1577,24 @@ Partial Friend Class frmAMPerson
                         saMandatoryLabels(25) = Nothing
                     End If
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_IHS_ELIG_STAT_MANDATORY) Or GetPracticePref(PreferenceKeyID.PSN_ADD_IHS_ELIG_STAT_MANDATORY_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_IHS_ELIG_STAT_MANDATORY) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_IHS_ELIG_STAT_MANDATORY_2) Then
                     saMandatoryFields(26) = cboUDS(10)
                     saMandatoryLabels(26) = lblIHSEligStatus
                     bZip_valid = True
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_TRIBAL_CLASS_MANDATORY) Or GetPracticePref(PreferenceKeyID.PSN_ADD_TRIBAL_CLASSIFICTN_MANDATORY_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_TRIBAL_CLASS_MANDATORY) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_TRIBAL_CLASSIFICTN_MANDATORY_2) Then
                     saMandatoryFields(27) = cboUDS(11)
                     saMandatoryLabels(27) = lblTribalClassification
                     bZip_valid = True
                 End If
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_DESCENDANCY_MANDATORY) Or GetPracticePref(PreferenceKeyID.PSN_ADD_DESCENDANCY_MANDATORY_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_DESCENDANCY_MANDATORY) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_DESCENDANCY_MANDATORY_2) Then
                     saMandatoryFields(28) = cboUDS(12)
                     saMandatoryLabels(28) = lblDecendancy
                     bZip_valid = True
                 End If
 
                 'Added code for Head of the Household.
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_GRD_FAMMEMB_MANDATORY) Or GetPracticePref(PreferenceKeyID.PSN_ADD_GRD_FAMMEMB_MANDATORY_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_GRD_FAMMEMB_MANDATORY) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_GRD_FAMMEMB_MANDATORY_2) Then
                     If (mbChartBtnClicked And Not mbChartExists) Or mbChartExists Then
                         ' The family list and head-of-household name are required as a pair in
                         ' slots 29 and 30, and cleared as a pair otherwise.
@@ -1606,7 +1616,7 @@ Partial Friend Class frmAMPerson
 
                 'Code added for PCVS 498598.
                 '----------------------------------------
-                If GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_PDP_MANDATORY) Or GetPracticePref(PreferenceKeyID.PSN_ADD_PDP_MANDATORY_2) Then
+                If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PSN_ADD_PDP_MANDATORY) Or gcODBC.GetPracticePref(PreferenceKeyID.PSN_ADD_PDP_MANDATORY_2) Then
                     ' Slot 31 holds cboUDS(9) under the PDP preference. Slot 23 can hold the same
                     ' combo under the UD9 preference.
                     saMandatoryFields(31) = cboUDS(9)
@@ -1614,7 +1624,7 @@ Partial Friend Class frmAMPerson
                     bZip_valid = True
                 End If
                 ' code added to display mandatory consent flag if enabled in practice preferences
-                If GetPracticePref(PreferenceKeyID.STD_PERSON_LU_CNST_WORDING) Then
+                If gcODBC.GetPracticePref(PreferenceKeyID.STD_PERSON_LU_CNST_WORDING) Then
                     ' The consent field is required whenever the practice consent-wording
                     ' preference is on, with no patient or chart condition.
                     saMandatoryFields(32) = txtPDP

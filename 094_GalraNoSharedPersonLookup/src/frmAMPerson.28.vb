@@ -53,7 +53,7 @@ Partial Friend Class frmAMPerson
 			ReDim vSQL(1)
 			vSQL(1) = New Epm.Components.Odbc.MITAREXTransTSType
 
-			vSQL(1).Sql = gcODBC.CreateTempTableConversion(msSelectRaceOrderTemp) & " (race_item_id uniqueidentifier null, " & "race varchar(MAX) , race_order int ) " & gcODBC.CreateTempTableOnCommitPreserveRows
+			vSQL(1).Sql = gcODBC.CreateTempTableConversion(msSelectRaceOrderTemp, vbNullString) & " (race_item_id uniqueidentifier null, " & "race varchar(MAX) , race_order int ) " & gcODBC.CreateTempTableOnCommitPreserveRows
 			iCount = gcODBC.DBExecManyTS(vSQL, False)
 			lRetVal = gcMisc.Process(iCount)
 
@@ -219,7 +219,7 @@ ErrHandler:
 			ReDim vSQL(1)
 			vSQL(1) = New Epm.Components.Odbc.MITAREXTransTSType
 
-			vSQL(1).Sql = gcODBC.CreateTempTableConversion(msCboRaceOrderTemp) & " (race_item_id uniqueidentifier null, " & "race varchar(MAX) , race_order int ) " & gcODBC.CreateTempTableOnCommitPreserveRows
+			vSQL(1).Sql = gcODBC.CreateTempTableConversion(msCboRaceOrderTemp, vbNullString) & " (race_item_id uniqueidentifier null, " & "race varchar(MAX) , race_order int ) " & gcODBC.CreateTempTableOnCommitPreserveRows
 			iCount = gcODBC.DBExecManyTS(vSQL, False)
 			lRetVal = gcMisc.Process(iCount)
 
@@ -435,7 +435,7 @@ ErrHandler:
 		Dim bResp As Boolean
 		With Me
 
-			If .ValidateData Then
+			If .ValidateData(True) Then
 
 				If (meMode = ModificationMode.ngAddPerson Or meMode = ModificationMode.ngAddPatient Or meMode = ModificationMode.ngUpdateRelationship Or meMode = ModificationMode.ngUpdateApptSched) And msPersonID = vbNullString Then
 

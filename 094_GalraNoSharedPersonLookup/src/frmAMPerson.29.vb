@@ -226,7 +226,7 @@ Partial Friend Class frmAMPerson
         ' handler also ends there.
         cmdChart.Enabled = False
 
-        If ValidateData() Then
+        If ValidateData(True) Then
             bDupPerson = False
 
             ' DuplicatePerson can set bDupPerson by reference even when it returns False. In that

@@ -1,5 +1,7 @@
 Partial Friend Class frmAMPerson
 	Inherits GalraNo.Epm.Base.NGEPMBaseForm
+	' Set once InitializeDrarivan has run, so the imaging set-up runs once.
+	Private drarivanLoaded As Boolean
 
 	''------------------------------------------------------------------------------
 	'' Function:Private sub MMOpenFamilyInfo
@@ -317,10 +319,10 @@ l_Error:
 			Try
 				GalraNo.[Shared].ImGear.License.InitilazeImageGearLicense()
 
-				If ImageGear.Windows.Forms.ImGearColorProfileSettings.GetActivationMode() = ImageGear.Windows.Forms.ImGearColorProfileActivationMode.Manual Then
-					ImageGear.Windows.Forms.ImGearColorProfileSettings.InitializeAndEnableProfiles()
+				If ImageGear.Core.ImGearColorProfileSettings.GetActivationMode() = ImageGear.Core.ImGearColorProfileActivationMode.Manual Then
+					ImageGear.Core.ImGearColorProfileSettings.InitializeAndEnableProfiles()
 				End If
-				ImageGear.Windows.Forms.ImGearColorBookSettings.InitializeColorBooks()
+				ImageGear.Core.ImGearColorBookSettings.InitializeColorBooks()
 				ImageGear.Formats.ImGearCommonFormats.Initialize()
 			Catch imgEx As ImageGear.Core.ImGearException
 				If imgEx.ErrorCode <> ImageGear.Core.ImGearErrorCodes.IMG_ERR_LICENSE_EXPIRED Then 'AR 15042

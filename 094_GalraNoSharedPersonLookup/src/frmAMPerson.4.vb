@@ -3,6 +3,59 @@ Imports GalraNo.Epm.Components.App
 
 Partial Friend Class frmAMPerson
     Inherits GalraNo.Epm.Base.NGEPMBaseForm
+    ' Indexes into the screen's control arrays, as the saving code uses them (frmAMPerson.10, .20):
+    ' txtAddress1/txtAddress2 0 billing and 1 secondary; txtContactPhone/txtContactExt 2 alternate
+    ' (the fax line), 3 second home and 4 cell phone.
+    Private Const PrimaryAddress As Short = 0
+    Private Const SecondaryAddress As Short = 1
+    Private Const PhoneFax As Short = 2
+    Private Const PhoneSecHome As Short = 3
+    Private Const PhoneCellPhone As Short = 4
+    ' The UDS combos in cboUDS, in the column order of the person UDS update (frmAMPerson.10).
+    Private Enum UDSElement
+        HomeLess = 0
+        MigrantWorker = 1
+        LanguageBarrier = 2
+        PublicHousing = 3
+        SchoolHlthCtr = 4
+        Race = 5
+        Ethnicity = 6
+        TribalAffiliation = 7
+        BloodQuantum = 8
+        VeteranStatus = 9
+        IHSEligibilityStatus = 10
+        ClassificationBeneficiary = 11
+        Descendancy = 12
+    End Enum
+    ' The same combos under the numbers of the UDS history slots 51 to 66 (uds4 is the coverage search box).
+    Private Const uds1 As Short = UDSElement.HomeLess
+    Private Const uds2 As Short = UDSElement.MigrantWorker
+    Private Const uds3 As Short = UDSElement.LanguageBarrier
+    Private Const uds5 As Short = UDSElement.PublicHousing
+    Private Const uds6 As Short = UDSElement.SchoolHlthCtr
+    Private Const uds7 As Short = UDSElement.Race
+    Private Const uds8 As Short = UDSElement.Ethnicity
+    Private Const uds9 As Short = UDSElement.TribalAffiliation
+    Private Const uds10 As Short = UDSElement.BloodQuantum
+    Private Const uds11 As Short = UDSElement.VeteranStatus
+    Private Const uds12 As Short = UDSElement.IHSEligibilityStatus
+    Private Const uds13 As Short = UDSElement.ClassificationBeneficiary
+    Private Const uds14 As Short = UDSElement.Descendancy
+    ' The client-defined fields 1 to 14 that CheckClientDefinedFieldForChange passes (frmAMPerson.21).
+    Private Const udsList1 As Short = 1
+    Private Const udsList2 As Short = 2
+    Private Const udsList3 As Short = 3
+    Private Const udsList4 As Short = 4
+    Private Const udsList5 As Short = 5
+    Private Const udsList6 As Short = 6
+    Private Const udsList7 As Short = 7
+    Private Const udsList8 As Short = 8
+    Private Const udsList9 As Short = 9
+    Private Const udsList10 As Short = 10
+    Private Const udsList11 As Short = 11
+    Private Const udsList12 As Short = 12
+    Private Const udsList13 As Short = 13
+    Private Const udsList14 As Short = 14
 
 #Region ".: Common Tasks/Properties"
 

@@ -653,7 +653,7 @@ Partial Friend Class frmAMPerson
         With objImageScan
           .PersonID = msPersonID
           .ImageFile1 = msImage
-          .ScanningMode = ScanningModes.EPM
+          .ScanningMode = ScanningModes.ngModePatientPicture
           If .ImageFile1 <> vbNullString Then
             If .WriteImageToDB = False Then
               GoTo ExitnInsertPerson

@@ -114,7 +114,7 @@ Partial Friend Class frmAMPerson
                     ' The workflow component is only notified when gcPlaybook has been set.
                     If Not gcPlaybook Is Nothing Then
                         'Cannot pass null object in .net
-                        gcPlaybook.MMPostMessage(NGP_FLOOR_STATE_SELECTED, Nothing, New Object() {msPersonID, msEncounterID})
+                        gcPlaybook.MMPostMessage(QBCalls.NGP_FLOOR_STATE_SELECTED, Nothing, New Object() {msPersonID, msEncounterID})
                     End If
                 End With
         End Select

@@ -115,7 +115,7 @@ Partial Friend Class frmAMPerson
         ' This runs only in MPI mode with a person ID already set, that is, an existing person
         ' or an ID pre-generated for the chart. A brand-new person without the chart path is
         ' linked only after the insert.
-        If gcEMPI.MPIMode = emMPI And Not msPersonID = vbNullString Then
+        If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And Not msPersonID = vbNullString Then
             ' Index 0 skips reading a selected external ID. With no external ID, a new one is
             ' fetched and the person is loaded from the MPI.
             If gcEMPI.SelectedIndex <> 0 Then
@@ -480,7 +480,7 @@ Partial Friend Class frmAMPerson
 
             ' An MRN from the external MPI is used only when QRF is off. An empty value or "0"
             ' aborts with msPersonID cleared and the function returns False.
-            If gcEMPI.MPIMode = emMPI And gcEMPI.UseQrfInd = "N" Then
+            If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal And gcEMPI.UseQrfInd = "N" Then
                 sMedRecNbr = GetExternalMPIMRN()
                 If sMedRecNbr = vbNullString Or sMedRecNbr = "0" Then
                     msPersonID = vbNullString
@@ -683,14 +683,14 @@ Partial Friend Class frmAMPerson
                         .Sql = "Update person set cell_phone = " & IIf(Not txtContactPhone(4).Text = vbNullString, "'" & Replace(txtContactPhone(4).Text, "'", "''") & "'", "NULL") &
                                 ", cell_phone_comment = " & IIf(Not (txtContactComment(5).Text = vbNullString), "'" & Replace(txtContactComment(5).Text, "'", "''") & "'", "NULL") &
                                 " where person_id = '" & msPersonID & "'"
-                        .Signature = ngODBCCrypt
+                        .Signature = SignatureFormat.ngODBCCrypt
                     End With
 
                     ' The result of this update is passed to gcMisc.Process. It does not stop
                     ' the steps that follow.
                     iResult = gcMisc.Process(gcODBC.DBExecManyTS(oPersonTrans, False, False))
 
-                    If gcEMPI.MPIMode = emMPI Then
+                    If gcEMPI.MPIMode = NGCEMPI.ngMPIMode.ngMPIModeExternal Then
                         If gcEMPI.UseQrfInd = "Y" Then
                             ' Under QRF the person is reloaded to obtain PersonNbr before the
                             ' external ID is created.

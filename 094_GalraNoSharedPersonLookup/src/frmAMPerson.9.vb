@@ -361,7 +361,7 @@ ErrorHandler:
             .Where = "where practice_id = '" & gcMisc.PracticeID & "' and person_id = '" & Replace(msPersonID, "'", "''") & "'"
             .VarColumns = "head_of_household_id"
             .Vars(1) = sHOHPersonID
-            .VarFormat(1) = ColumnDataFormat_Z
+            .VarFormat(1) = TransTypeFormat.ColumnDataFormat_Z
         End With
         'Update the data
         Status = gcMisc.Process(gcODBC.DBTransSingle(moTrans, mcTrans, Nothing))

@@ -41,7 +41,11 @@ Partial Friend Class frmAMPerson
                 ' With a patient link created, we can now processes GOs for other enabled MPI's.
                 .ProcessOtherEnabledMPIs(msPersonID)
             ElseIf .PatSynchInd = "Y" Then
-                sEMPIID = CreateExternalID()
+                ' The index creates the external ID (NGMiniAdd), as the QRF check in
+                ' frmAMPerson.34 does after setting the birth date and SSN.
+                .DOB = txtBirthDate.Text
+                .SSN = txtSSN.Text
+                sEMPIID = .NGMiniAdd(Trim(txtFirst.Text), Trim(txtLast.Text), cboSex.Text, Trim(txtMiddle.Text))
                 .CreatePatientLink(msPersonID, sEMPIID)
 
                 ' With a patient link created, we can now processes GOs for other enabled MPI's.

@@ -20,6 +20,8 @@ Imports GalraNo.Epm.Components.UI
 
 Partial Friend Class frmAMPerson
 	Inherits NGEPMBaseForm
+	' The length of a person ID (a GUID as text), as the other person checks use it (frmAMPerson.33).
+	Private Const nmcGuid As Integer = 36
 #Region "Properties"
 
 #End Region
@@ -140,7 +142,7 @@ Partial Friend Class frmAMPerson
            Dim Index As Short = txtContactPhone.GetIndex(eventSender)
 
            ' Puts the caret at the start of the masked box on entry and again on leave.
-           gcEventsSettings.UseObject(txtContactPhone(Index), mmCaretHome)
+           gcEventsSettings.UseObject(txtContactPhone(Index), GalraNo.Epm.Components.EventSettings.EventAction.mmCaretHome)
 
            If Index = 4 Then
                ' Phone 4 is recorded as contact index 5 because 4 already stands for the e-mail
@@ -156,10 +158,10 @@ Partial Friend Class frmAMPerson
        Private Sub txtContactPhone_Leave(ByVal Eventsender As System.Object, ByVal EventArgs As System.EventArgs) Handles txtContactPhone.Leave
            Dim Index As Short = txtContactPhone.GetIndex(eventSender)
 
-           gcEventsSettings.UseObject(txtContactPhone(Index), mmCaretHome)
+           gcEventsSettings.UseObject(txtContactPhone(Index), GalraNo.Epm.Components.EventSettings.EventAction.mmCaretHome)
        End Sub
        Private Sub lstSlidingFees_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstSlidingFees.ItemDblClick
-           If AreaType <> NGEPMLISTBOXLib.zenreroAreaTypeEnum.zenreroItemArea Then
+           If AreaType <> GalraNo.Epm.Components.ListBox.ListBoxAreaType.constText Then
                Exit Sub
            End If
 
@@ -187,7 +189,7 @@ Partial Friend Class frmAMPerson
        End Sub
 
        Private Sub lstFamilyInfo_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstFamilyInfo.ItemDblClick
-           If AreaType <> NGEPMLISTBOXLib.zenreroAreaTypeEnum.zenreroItemArea Then
+           If AreaType <> GalraNo.Epm.Components.ListBox.ListBoxAreaType.constText Then
                Exit Sub
            End If
 
@@ -284,7 +286,7 @@ Partial Friend Class frmAMPerson
                        .ItemLevel(nSwapWith) = nItemLevel
                        .Selected(nSwapWith) = True
                        If bPicture Then
-                           .CellPictureAlign(nSwapWith, 1) = zenreroAlignCenter
+                           .CellPictureAlign(nSwapWith, 1) = GalraNo.Epm.Components.ListBox.PictureHAlignments.Center
                        End If
 					' Writes the new list order back to seq_nbr so the next load, ordered by
 					' seq_nbr, shows the same order.
@@ -320,7 +322,7 @@ ErrorHandler:
 		If Len(msPersonID) = nmcGuid Then
 			With mcTrans
 				Call .Init()
-				.Trans = mcTrans.zenreroTSSelect
+				.Trans = "SELECT"
 
 				.Table = "practice_person_sliding_fee a, " & "sliding_fee_sched_mstr s"
 
@@ -334,8 +336,8 @@ ErrorHandler:
 				' FormatCol counts columns from 1 (here eff_date and exp_date), while
 				' TextMatrix elsewhere counts from 0. So TextMatrix 1 and 2 are the dates and
 				' 5 is person_sliding_fee_sched_id.
-				.FormatCol(2) = mcTrans.zenreroFmtDateShortCentury
-				.FormatCol(3) = mcTrans.zenreroFmtDateShortCentury
+				.FormatCol(2) = TransTypeFormat.mmFormatDate
+				.FormatCol(3) = TransTypeFormat.mmFormatDate
 
 			End With
 
@@ -368,7 +370,7 @@ ErrorHandler:
 
 		With mclstSlidingFees
 			For nListIndex = 0 To CShort(.ListCount - 1)
-				sID = gcODBC.DBFormat(.TextMatrix(nListIndex, 5), NGODBCLib.zenreroNumCol)
+				sID = gcODBC.DBFormat(.TextMatrix(nListIndex, 5), TransTypeFormat.mmFormatInt)
 
 				ReDim Preserve sqlTran(nListIndex + 1)
 				sqlTran(nListIndex + 1) = New MITAREXTransTSType
@@ -494,10 +496,10 @@ ErrorHandler:
 			.AltKeyID = msHOHID
 			' Requires a selected row; dates come from TextMatrix columns 1 and 2 and the
 			' schedule ID from column 5.
-			.Date1 = gcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 1), mcTrans.zenreroFmtDateShortCentury)
-			.Date2 = gcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 2), mcTrans.zenreroFmtDateShortCentury)
+			.Date1 = gcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 1), TransTypeFormat.mmFormatDate)
+			.Date2 = gcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 2), TransTypeFormat.mmFormatDate)
 			.DisplayForm = .ModeSlidingFeeVerification
-			.SlidingFeeSchedulesID = gcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 5), mcTrans.zenreroFmtNumCol)
+			.SlidingFeeSchedulesID = gcODBC.DBFormat(mclstSlidingFees.TextMatrix(mclstSlidingFees.ListIndex, 5), TransTypeFormat.mmFormatInt)
 			.DisableFamilyInfo = IIf(msHOHID = "", True, False)
 			.Go()
 
@@ -547,7 +549,7 @@ ErrorHandler:
 
            With mcTrans
                Call .Init()
-               .Trans = mcTrans.zenreroTSSelect
+               .Trans = "SELECT"
 
                .Table = "practice_person_family_info a"
 
@@ -566,11 +568,11 @@ ErrorHandler:
 
                .OrderBy = "ORDER BY a.exp_date"
 
-               .FormatCol(2) = mcTrans.zenreroFmtCurrency
-               .FormatCol(3) = mcTrans.zenreroFmtHALeft
-               .FormatCol(4) = mcTrans.zenreroFmtDateShortCentury
-               .FormatCol(5) = mcTrans.zenreroFmtDateShortCentury
-               .FormatCol(6) = mcTrans.zenreroFmtDateShortCentury
+               .FormatCol(2) = TransTypeFormat.mmFormatMoney
+               .FormatCol(3) = TransTypeFormat.mmFormatText
+               .FormatCol(4) = TransTypeFormat.mmFormatDate
+               .FormatCol(5) = TransTypeFormat.mmFormatDate
+               .FormatCol(6) = TransTypeFormat.mmFormatDate
            End With
 
            nResult = gcODBC.DBTransMulti(lstFamilyInfo, mcTrans, miNumCols, mlNumRows)
@@ -623,7 +625,7 @@ ErrorHandler:
 
            Select Case nChoice
                Case 1 'New
-                   gcPlaybook.MMStatusMsg(PLAYBOOKLib.msgc.zenreroMsgPopClear)
+                   gcPlaybook.MMStatusMsg(GalraNo.Epm.Components.Playbook.StatusMsgCalls.ngMMStatusMsgClear)
 
                    ' In an add mode with no person ID yet, the person is validated and inserted
                    ' first so the new support role has a person to attach to.
@@ -670,8 +672,8 @@ ErrorHandler:
 
                        ' Hiding asks for confirmation through HideList first; unhiding in the
                        ' Else branch does not ask.
-                       If gcMisc.HideList(msDescription, True) Then
-                           gcAppHelper.Hide(Business_Rules.Table.TableOrViewName(SystemFormsTableName.zenreroPersonSupportRole), True, msPersonID, sKeyID)
+                       If gcMisc.HideList(msDescription, True, 1) Then
+                           gcAppHelper.Hide("person_support_role", True, msPersonID, sKeyID)
                        Else
                            Exit Sub
                        End If
@@ -679,7 +681,7 @@ ErrorHandler:
                        With mclstSupportRoleInfo
                            Dim sKeyID As String
                            sKeyID = .TextMatrix(.ListIndex, 0)
-                           gcAppHelper.Hide(Business_Rules.Table.TableOrViewName(SystemFormsTableName.zenreroPersonSupportRole), False, msPersonID, sKeyID)
+                           gcAppHelper.Hide("person_support_role", False, msPersonID, sKeyID)
                        End With
 
                    End If

@@ -65,8 +65,8 @@ Partial Friend Class frmAMPerson
                ' Open and Delete act on the selected row, so they are turned on only when the
                ' list has at least one row.
                If mclstExternal.ListCount > 0 Then
-                   .MenuItem(2).Enabled = True
-                   .MenuItem(3).Enabled = True
+                   .Item(2).Enabled = True
+                   .Item(3).Enabled = True
                End If
 
                ' Called without an argument, the default vbNullString reaches here as Nothing and
@@ -159,10 +159,10 @@ CleanUp:
                'the list is blank, so disable the context menu options
                If mclstEmployers.ListCount <= 0 Then
 
-                   .MenuItem(2).Enabled = False
-                   .MenuItem(3).Enabled = False
+                   .Item(2).Enabled = False
+                   .Item(3).Enabled = False
 
-                   .MenuItem(5).Enabled = False
+                   .Item(5).Enabled = False
 
                End If
 

@@ -9,6 +9,26 @@ Imports GalraNo.Epm.Components.Playbook
 Imports GalraNo.Epm.Components.SystemForms
 Partial Friend Class frmAMPerson
     Inherits NGEPMBaseForm
+    ' Column styles as this file names them. MITAREXListBox.ColumnStyle (003) knows only width-lock,
+    ' alignment, tooltip and multiline bits, none of which these names are, so they leave a column plain.
+    Private Enum ListBoxStyles
+        [cint] = 0
+        cnum = 0
+        cedt = 0
+        cdisable = 0
+    End Enum
+    ' Columns of the patient's provider list (the select in this file): the specialty code, and
+    ' the effective and expiration dates selected again for display.
+    Private Enum ncpcol
+        ncpspec = 8
+        ncpedate = 9
+        ncpxdate = 10
+    End Enum
+    ' Columns of that list's array: the ud_pat_prov_nbr member number and the empty sixth column it labels.
+    Private Enum pmcol
+        pmMBRID = 5
+        pmPREF = 6
+    End Enum
 
 
 #Region "GLOBALS"

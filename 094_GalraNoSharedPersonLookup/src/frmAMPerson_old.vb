@@ -221,7 +221,7 @@ Partial Friend Class frmAMPerson
         If txtPCP.Text = vbNullString Then
             msPrimaryCare = vbNullString
         Else
-            msPrimaryCare = (If(lstSearch.ListIndex = -1, vbNullString, lstSearch.Item(lstSearch.ListIndex, 0).Text))
+            msPrimaryCare = (If(lstSearch.ListIndex = -1, vbNullString, lstSearch.CellText(lstSearch.ListIndex, 0)))
         End If
     End Sub
 
@@ -256,7 +256,7 @@ Partial Friend Class frmAMPerson
         If txtPDP.Text = vbNullString Then
             msPrimaryDental = vbNullString
         Else
-            msPrimaryDental = (If(lstSearchDental.ListIndex = -1, vbNullString, lstSearchDental.Item(lstSearchDental.ListIndex, 0).Text))
+            msPrimaryDental = (If(lstSearchDental.ListIndex = -1, vbNullString, lstSearchDental.CellText(lstSearchDental.ListIndex, 0)))
         End If
 
     End Sub

@@ -160,14 +160,14 @@ Partial Friend Class frmChartDtl
         With gcODBC
             ' These practice preferences supply the label texts that PositionControls uses to
             ' decide which fields are shown.
-            lblUD(1).Text = CStr(.GetPracticePref(PrefKeys.lChartDtlUserDefined1Desc, False))
-            lblUD(2).Text = CStr(.GetPracticePref(PrefKeys.lChartDtlUserDefined2Desc, False))
-            lblUD(3).Text = CStr(.GetPracticePref(PrefKeys.lChartDtlUserDefined3Desc, False))
-            lblUD(4).Text = CStr(.GetPracticePref(PrefKeys.lChartDtlUserDefined4Desc, False))
-            lblUD(5).Text = CStr(.GetPracticePref(PrefKeys.ChartDtlUserDefined1Desc, False))
-            lblUD(6).Text = CStr(.GetPracticePref(PrefKeys.ChartDtlUserDefined2Desc, False))
-            lblUD(7).Text = CStr(.GetPracticePref(PrefKeys.ChartDtlUserDefined3Desc, False))
-            lblUD(8).Text = CStr(.GetPracticePref(PrefKeys.ChartDtlUserDefined4Desc, False))
+            lblUD(1).Text = CStr(.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.lChartDtlUserDefined1Desc, False))
+            lblUD(2).Text = CStr(.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.lChartDtlUserDefined2Desc, False))
+            lblUD(3).Text = CStr(.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.lChartDtlUserDefined3Desc, False))
+            lblUD(4).Text = CStr(.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.lChartDtlUserDefined4Desc, False))
+            lblUD(5).Text = CStr(.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.ChartDtlUserDefined1Desc, False))
+            lblUD(6).Text = CStr(.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.ChartDtlUserDefined2Desc, False))
+            lblUD(7).Text = CStr(.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.ChartDtlUserDefined3Desc, False))
+            lblUD(8).Text = CStr(.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.ChartDtlUserDefined4Desc, False))
         End With
 
         ' Keeps the lookup button above the marketing controls it overlaps.
@@ -247,7 +247,7 @@ Partial Friend Class frmChartDtl
 
         ' The outsourcing-exemption box is shown and usable only when this practice preference
         ' is on.
-        If Not gcODBC.GetPracticePref(PrefKeys.chartDtlExcludeMedicalOutsource, False) Then
+        If Not gcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.chartDtlExcludeMedicalOutsource, False) Then
             chkExemptOutsource.Visible = False
             chkExemptOutsource.Enabled = False
         Else

@@ -23,6 +23,17 @@ Partial Friend Class frmPersonLookup
     Inherits GalraNo.Epm.Base.NGEPMBaseForm
     Implements IMessageFilter
 
+    ''' <summary>
+    ''' Listing columns read by number elsewhere in the form. The search puts
+    ''' ec.enterprise_chart_ind just before med_rec_nbr (42), in the "Ent Chart" column (41).
+    ''' No select of the lookup fills a share type or inclusion/exclusion ID: those two get the
+    ''' hidden columns 75 and 76 past the others, so their cells read empty.
+    ''' </summary>
+    Private Enum eColumns
+        miDEF_ENT_CHART_IND = 41
+        miPATIENT_SHARE_TYPE = 75
+        miINCL_EXCL_ID = 76
+    End Enum
 
     Private Sub CenterForm()
 
@@ -56,9 +67,9 @@ Partial Friend Class frmPersonLookup
             .MMMisc = gcMisc
             .MMODBC = gcODBC
 
-            ' Every column index used below must stay within 0–74. Adding a column past 74 means
+            ' Every column index used below must stay within 0–76. Adding a column past 76 means
             ' raising this count first.
-            .Columns = 75
+            .Columns = 77
 
             .ColumnCounter(42) = 2
 
@@ -376,6 +387,10 @@ Partial Friend Class frmPersonLookup
             .ColumnStyle(73) = 256
             .ColumnWidth(74) = 0  'Eligibility Status
             .ColumnStyle(74) = 256
+            .ColumnWidth(eColumns.miPATIENT_SHARE_TYPE) = 0
+            .ColumnStyle(eColumns.miPATIENT_SHARE_TYPE) = 256
+            .ColumnWidth(eColumns.miINCL_EXCL_ID) = 0
+            .ColumnStyle(eColumns.miINCL_EXCL_ID) = 256
 
             ' SetHeader runs only after every width, caption and style above has been assigned.
             .SetHeader()

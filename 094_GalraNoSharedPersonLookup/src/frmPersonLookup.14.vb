@@ -39,61 +39,61 @@ Partial Class frmPersonLookup
         ' and never sets up cmdOK or cmdAccept; the other modes set up both.
         If meSearchMode = SearchMode.ngSearchExternalMPI And gcEMPI.MPIMode = NGCEMPI.ngMPIMode.MultiSite Then
             With gcMisc
-                SetupImage(imgLookup, "INTERFACES")
+                MITAREXImages.SetupImage(imgLookup, "INTERFACES")
             End With
-            SetupImage(pSortAsc, "LISTSORTASC")
-            SetupImage(pSortDesc, "LISTSORTDESC")
-            SetupImage(pFolder, "LISTFOLDER")
+            MITAREXImages.SetupImage(pSortAsc, "LISTSORTASC")
+            MITAREXImages.SetupImage(pSortDesc, "LISTSORTDESC")
+            MITAREXImages.SetupImage(pFolder, "LISTFOLDER")
 
-            SetupImage(pEarth, "LISTINTERNETSENT")
-            SetupImage(pEntChart, "LISTENTERPRISECHART")
-            SetupImage(pPractice, "LISTPRACTICE")
-            SetupImage(imgBolt(0), "Bolt2")
-            SetupImage(imgBolt(1), "Bolt2")
-            SetupImage(imgBolt(2), "Bolt2")
-            SetupImage(imgBolt(3), "Bolt2")
-            SetupImage(imgBolt(4), "Bolt2")
-            SetupImage(imgKey(0), "KEY")
-            SetupImage(imgKey(1), "KEY")
+            MITAREXImages.SetupImage(pEarth, "LISTINTERNETSENT")
+            MITAREXImages.SetupImage(pEntChart, "LISTENTERPRISECHART")
+            MITAREXImages.SetupImage(pPractice, "LISTPRACTICE")
+            MITAREXImages.SetupImage(imgBolt(0), "Bolt2")
+            MITAREXImages.SetupImage(imgBolt(1), "Bolt2")
+            MITAREXImages.SetupImage(imgBolt(2), "Bolt2")
+            MITAREXImages.SetupImage(imgBolt(3), "Bolt2")
+            MITAREXImages.SetupImage(imgBolt(4), "Bolt2")
+            MITAREXImages.SetupImage(imgKey(0), "KEY")
+            MITAREXImages.SetupImage(imgKey(1), "KEY")
 
-            SetupCommandButton(cmdNew, "")
-            SetupCommandButton(cmdClear, "")
-            SetupCommandButton(cmdClose, "")
-            SetupCommandButton(cmdFind, "")
-            SetupCommandButton(cmdArrow, "")
-            SetupCommandButton(cmdSelf, "")
-            SetupCommandButton(cmdMenu, "")
-            SetupCommandButton(cmdOpen, "")
+            MITAREXImages.SetupCommandButton(cmdNew, "")
+            MITAREXImages.SetupCommandButton(cmdClear, "")
+            MITAREXImages.SetupCommandButton(cmdClose, "")
+            MITAREXImages.SetupCommandButton(cmdFind, "")
+            MITAREXImages.SetupCommandButton(cmdArrow, "")
+            MITAREXImages.SetupCommandButton(cmdSelf, "")
+            MITAREXImages.SetupCommandButton(cmdMenu, "")
+            MITAREXImages.SetupCommandButton(cmdOpen, "")
         Else
             With gcMisc
-                SetupImage(imgLookup, "Rolodex")
+                MITAREXImages.SetupImage(imgLookup, "Rolodex")
             End With
-            SetupImage(pSortAsc, "LISTSORTASC")
-            SetupImage(pSortDesc, "LISTSORTDESC")
-            SetupImage(pFolder, "LISTFOLDER")
+            MITAREXImages.SetupImage(pSortAsc, "LISTSORTASC")
+            MITAREXImages.SetupImage(pSortDesc, "LISTSORTDESC")
+            MITAREXImages.SetupImage(pFolder, "LISTFOLDER")
 
-            SetupImage(pEarth, "WORLDTINY")
+            MITAREXImages.SetupImage(pEarth, "WORLDTINY")
 
-            SetupImage(pEntChart, "LISTENTCHART")
-            SetupImage(pPractice, "LISTPRACTICE")
-            SetupImage(imgBolt(0), "Bolt2")
-            SetupImage(imgBolt(1), "Bolt2")
-            SetupImage(imgBolt(2), "Bolt2")
-            SetupImage(imgBolt(3), "Bolt2")
-            SetupImage(imgBolt(4), "Bolt2")
-            SetupImage(imgKey(0), "KEY")
-            SetupImage(imgKey(1), "KEY")
+            MITAREXImages.SetupImage(pEntChart, "LISTENTCHART")
+            MITAREXImages.SetupImage(pPractice, "LISTPRACTICE")
+            MITAREXImages.SetupImage(imgBolt(0), "Bolt2")
+            MITAREXImages.SetupImage(imgBolt(1), "Bolt2")
+            MITAREXImages.SetupImage(imgBolt(2), "Bolt2")
+            MITAREXImages.SetupImage(imgBolt(3), "Bolt2")
+            MITAREXImages.SetupImage(imgBolt(4), "Bolt2")
+            MITAREXImages.SetupImage(imgKey(0), "KEY")
+            MITAREXImages.SetupImage(imgKey(1), "KEY")
 
-            SetupCommandButton(cmdNew, "")
-            SetupCommandButton(cmdClear, "")
-            SetupCommandButton(cmdClose, "")
-            SetupCommandButton(cmdOK, "")
-            SetupCommandButton(cmdFind, "")
-            SetupCommandButton(cmdArrow, "")
-            SetupCommandButton(cmdSelf, "")
-            SetupCommandButton(cmdMenu, "")
-            SetupCommandButton(cmdAccept, "")
-            SetupCommandButton(cmdOpen, "")
+            MITAREXImages.SetupCommandButton(cmdNew, "")
+            MITAREXImages.SetupCommandButton(cmdClear, "")
+            MITAREXImages.SetupCommandButton(cmdClose, "")
+            MITAREXImages.SetupCommandButton(cmdOK, "")
+            MITAREXImages.SetupCommandButton(cmdFind, "")
+            MITAREXImages.SetupCommandButton(cmdArrow, "")
+            MITAREXImages.SetupCommandButton(cmdSelf, "")
+            MITAREXImages.SetupCommandButton(cmdMenu, "")
+            MITAREXImages.SetupCommandButton(cmdAccept, "")
+            MITAREXImages.SetupCommandButton(cmdOpen, "")
         End If
 
         With gcEventsSettings
@@ -121,7 +121,7 @@ Partial Class frmPersonLookup
 
 
         ' The icon is built from the image loaded just above, so this must follow
-        ' SetupImage(imgLookup). A non-Bitmap image throws here and jumps to the handler, which
+        ' MITAREXImages.SetupImage(imgLookup). A non-Bitmap image throws here and jumps to the handler, which
         ' skips the search-field setup and FormatForm.
         Me.Icon = System.Drawing.Icon.FromHandle(DirectCast(Me.imgLookup.Image, Bitmap).GetHicon())
 

@@ -7,6 +7,13 @@ Imports GalraNo.Epm.Components.UI
 Partial Friend Class frmPersonLookup
   Inherits GalraNo.Epm.Base.NGEPMBaseForm
   Implements IMessageFilter
+    ' The search-by choices: column 1 of cboSearchBy, as the search reads them (frmPersonLookup.8:
+    ' 0 med_rec_nbr, 1 person_nbr, 2 other_id_number).
+    Private Enum SearchBy
+        ngSearchByMedRecNbr = 0
+        ngSearchByPersonNbr = 1
+        ngSearchByOtherIdNbr = 2
+    End Enum
 
 
   ''' <summary>

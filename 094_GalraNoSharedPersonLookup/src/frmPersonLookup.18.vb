@@ -334,9 +334,9 @@ Partial Friend Class frmPersonLookup
 
         ' 3011 is the status reported for a self pick.
         miPersonStatus = 3011
-        If Not gcPlaybook Is Nothing Then gcPlaybook.MMPostMessage(QBCalls.PostPerson, vbNullString, msPersonID, sContactType)
+        If Not gcPlaybook Is Nothing Then gcPlaybook.MMPostMessage(GalraNo.Epm.Components.Playbook.QBCalls.PostPerson, vbNullString, msPersonID, sContactType)
         'task# ENTCHRT integration-65615
-        If Not gcPlaybook Is Nothing Then gcPlaybook.MMPostMessage(QBCalls.INTGENT_PL_THEN_LOAD, vbNullString, geSourceForm)
+        If Not gcPlaybook Is Nothing Then gcPlaybook.MMPostMessage(GalraNo.Epm.Components.Playbook.QBCalls.INTGENT_PL_THEN_LOAD, vbNullString, geSourceForm)
 
         oPersonLookup = Nothing
 
@@ -392,7 +392,7 @@ Partial Friend Class frmPersonLookup
 
             Case SearchMode.ngSearchEncGuarantor
                 'POST QB-5095 to set Encounter Guarantor
-                If Not gcPlaybook Is Nothing Then gcPlaybook.MMPostMessage(QBCalls.PostEncounterGuarantor, vbNullString, msPatientPersonID, msEncID)
+                If Not gcPlaybook Is Nothing Then gcPlaybook.MMPostMessage(GalraNo.Epm.Components.Playbook.QBCalls.PostEncounterGuarantor, vbNullString, msPatientPersonID, msEncID)
         End Select
     End Sub
 

@@ -3,6 +3,8 @@ Imports GalraNo.Epm.Components
 
 Partial Class frmPersonLookup
     Inherits GalraNo.Epm.Base.NGEPMBaseForm
+    ' True while SelectItem runs (set and cleared around it below).
+    Private g As Boolean
 
     ''' <summary>
     ''' Sorts on header clicks and toggles the row check mark. Nothing happens on an empty list or
@@ -32,14 +34,14 @@ Partial Class frmPersonLookup
                         If Not .ColumnPicture(ColNum) Is Nothing Then
                             If .ColumnPicture(ColNum).Equals(pSortAsc) Then 'sort descending
                                 If ColNum <> 10 AndAlso ColNum <> 14 AndAlso ColNum <> 34 Then
-                                    .SortDependents(-1, ColNum, ngSortDescending)
+                                    .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.sortDescending)
                                 Else
                                     If ColNum = 10 Then
-                                        .SortDependents(-1, 11, ngSortDescending)
+                                        .SortDependents(-1, 11, GalraNo.Epm.Components.ListBox.ListBoxSort.sortDescending)
                                     ElseIf ColNum = 14 Then
-                                        .SortDependents(-1, 15, ngSortDescending)
+                                        .SortDependents(-1, 15, GalraNo.Epm.Components.ListBox.ListBoxSort.sortDescending)
                                     Else
-                                        .SortDependents(-1, 35, ngSortDescending)
+                                        .SortDependents(-1, 35, GalraNo.Epm.Components.ListBox.ListBoxSort.sortDescending)
                                     End If
                                 End If
                                 .ColumnPicture(ColNum) = pSortDesc
@@ -48,14 +50,14 @@ Partial Class frmPersonLookup
                                 ' one, so only one column shows an arrow.
                                 .ColumnPicture(miSortCol) = Nothing
                                 If ColNum <> 10 AndAlso ColNum <> 14 AndAlso ColNum <> 34 Then
-                                    .SortDependents(-1, ColNum, ngSortAscending)
+                                    .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending)
                                 Else
                                     If ColNum = 10 Then
-                                        .SortDependents(-1, 11, ngSortAscending)
+                                        .SortDependents(-1, 11, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending)
                                     ElseIf ColNum = 14 Then
-                                        .SortDependents(-1, 15, ngSortAscending)
+                                        .SortDependents(-1, 15, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending)
                                     Else
-                                        .SortDependents(-1, 35, ngSortAscending)
+                                        .SortDependents(-1, 35, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending)
                                     End If
                                 End If
                                 .ColumnPicture(ColNum) = pSortAsc
@@ -70,18 +72,18 @@ Partial Class frmPersonLookup
                             If .ColumnPicture(ColNum).Equals(pSortAsc) Then 'sort descending
                                 Select Case ColNum
                                     Case 19
-                                        .SortDependents(-1, 43, ngSortDescending)
+                                        .SortDependents(-1, 43, GalraNo.Epm.Components.ListBox.ListBoxSort.sortDescending)
                                     Case 42
-                                        .SortDependents(-1, 42, ngSortDescending, False, Me.Text)
+                                        .SortDependents(-1, 42, GalraNo.Epm.Components.ListBox.ListBoxSort.sortDescending, False, Me.Text)
                                 End Select
                                 .ColumnPicture(ColNum) = pSortDesc
                             Else
                                 .ColumnPicture(miSortCol) = Nothing
                                 Select Case ColNum
                                     Case 19
-                                        .SortDependents(-1, 43, ngSortAscending)
+                                        .SortDependents(-1, 43, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending)
                                     Case 42
-                                        .SortDependents(-1, 42, ngSortAscending, False, Me.Text)
+                                        .SortDependents(-1, 42, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending, False, Me.Text)
                                 End Select
                                 .ColumnPicture(ColNum) = pSortAsc
                             End If
@@ -95,11 +97,11 @@ Partial Class frmPersonLookup
                         If ColNum >= 4 Then
                             If Not .ColumnPicture(ColNum) Is Nothing Then 'exists
                                 If .ColumnPicture(ColNum).Equals(pSortAsc) Then 'sort descending
-                                    .SortDependents(-1, ColNum, ngSortDescending)
+                                    .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.sortDescending)
                                     .ColumnPicture(ColNum) = pSortDesc
                                 Else
                                     .ColumnPicture(miSortCol) = Nothing
-                                    .SortDependents(-1, ColNum, ngSortAscending)
+                                    .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.sortAscending)
                                     .ColumnPicture(ColNum) = pSortAsc
                                 End If
                                 miSortCol = ColNum
@@ -438,7 +440,7 @@ Proc_Exit:
 
 HandleErr:
         If Not gcMisc.SilentMode Then
-            iRet = gcMisc.Process(gcMisc.MMErrorMsg(Err, TypeName(Me), "GetDocTypeFields"))
+            gcMisc.MMErrorMsg(Err, TypeName(Me), "GetDocTypeFields")
         End If
         GoTo Proc_Exit
     End Sub
@@ -474,7 +476,7 @@ Proc_Exit:
 
 HandleErr:
         If Not gcMisc.SilentMode Then
-            giMMStatus = gcMisc.Process(gcMisc.MMErrorMsg(Err, TypeName(Me), "SortArray"))
+            gcMisc.MMErrorMsg(Err, TypeName(Me), "SortArray")
         End If
         GoTo Proc_Exit
     End Sub

@@ -20,6 +20,16 @@ Imports GalraNo.NextMD
 
 Partial Friend Class frmPersonLookup
 	Inherits GalraNo.Epm.Base.NGEPMBaseForm
+    ' The patient portal menu items by the IDs that frmPersonLookup.14 gives them.
+    Private Enum NextMDMenuItems
+        Enroll = 275
+        Lock = 300
+        Unlock = 325
+        SendMessage = 350
+        ExportTemplate = 375
+        ImportTemplate = 400
+        RevokeTemplate = 425
+    End Enum
 
     ''' <summary>
     ''' Handles opening of the selected chart. Is it a patient, new? Close the form and open selected chart.

@@ -41,6 +41,14 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Friend Class frmPersonLookup
     Inherits NGEPMBaseForm
     Implements IMessageFilter
+    ' Set when <CTRL/M> has cleared the user-defined fields; the next search clears it.
+    Private mbUDFieldsCleared As Boolean
+    ' sys_info.scoping_level as the other person searches read it (082 modPersonPayer): 1 limits
+    ' persons to the enterprise, 2 to the practice.
+    Private Enum ngeScopeLevel
+        ngeEnterprise = 1
+        ngePractice = 2
+    End Enum
 
     Private Sub FindItems()
 
@@ -469,7 +477,7 @@ Partial Friend Class frmPersonLookup
                 End If
 
                 If msPatientShareType <> "I" Then
-                    If miScopeLevel = Common.ngeScopeLevel.ngeEnterprise Then
+                    If miScopeLevel = ngeScopeLevel.ngeEnterprise Then
                         If mbL4Lookup = True And mbDOBSecureLookup = True Then
                             .Where = "WHERE (substring(per.ssn,6,4) = '" & gcODBC.DBCheckSingleQuotes(txtL4DSSN.Text) & "' and per.date_of_birth = '" & gcODBC.DBFormat(txtDOBSecure.Text, TransTypeFormat.FormatD2, False) & "' and per.enterprise_id = '" & gcMisc.EnterpriseID & "') "
                         ElseIf mbL4Lookup = True Then
@@ -485,7 +493,7 @@ Partial Friend Class frmPersonLookup
                             End If
                         End If
 
-                    ElseIf miScopeLevel = Common.ngeScopeLevel.ngePractice Then
+                    ElseIf miScopeLevel = ngeScopeLevel.ngePractice Then
                         If mbL4Lookup = True And mbDOBSecureLookup = True Then
                             .Where = "WHERE (substring(per.ssn,6,4) = '" & gcODBC.DBCheckSingleQuotes(txtL4DSSN.Text) & "' and per.date_of_birth = '" & gcODBC.DBFormat(txtDOBSecure.Text, TransTypeFormat.FormatD2, False) & "' and per.practice_id = '" & gcMisc.PracticeID & "') "
                         ElseIf mbL4Lookup = True Then

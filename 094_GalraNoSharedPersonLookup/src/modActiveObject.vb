@@ -166,20 +166,20 @@ Friend Module modActiveObject
                         ' AddItem calls above. Reordering those calls would attach each permission
                         ' to the wrong item. The ngPopPatientPortal constants carry the same
                         ' positions.
-                        mcNextMDMenuOnlineFormsLocal.List(1).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalSendOnlineForm)
-                        mcNextMDMenuOnlineFormsLocal.List(2).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalImportOnlineForm)
-                        mcNextMDMenuOnlineFormsLocal.List(3).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalRevokeOnlineForm)
+                        mcNextMDMenuOnlineFormsLocal.Item(1).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalSendOnlineForm)
+                        mcNextMDMenuOnlineFormsLocal.Item(2).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalImportOnlineForm)
+                        mcNextMDMenuOnlineFormsLocal.Item(3).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalRevokeOnlineForm)
                     End With
 
                 End If
             End If
 
             ' set display name
-            If .List(1).Enabled Then
+            If .Item(1).Enabled Then
                 ' List(1) is the Access Active Patient item, the first one added. The active
                 ' patient's name and the Ctrl+Shift+F8 hint are appended only when that item is
                 ' enabled, that is, when an active patient exists and access is allowed.
-                .List(1).Text = .List(1).Text & Space(5) & "[" & gcActivePatient.PatientName & "]" & vbTab & "Ctrl+Shift+F8"
+                .Item(1).Text = .Item(1).Text & Space(5) & "[" & gcActivePatient.PatientName & "]" & vbTab & "Ctrl+Shift+F8"
             End If
 
             ' A return of -1 is treated as no selection. Otherwise it is the ID given to AddItem
@@ -444,8 +444,8 @@ ErrorHandler:
             .AddItem("Set &Active Account", 200, , eSource = ActiveObjectSource.mmAOAcctSource _
                 Or eSource = ActiveObjectSource.mmAOChargeSource And sID <> Nothing)
             ' set display name
-            If .List(1).Enabled Then
-                .List(1).Text = .List(1).Text & Space(5) & "[" & gcActiveAccount.AccountName & "]" & vbTab & "Ctrl+Shift+F8"
+            If .Item(1).Enabled Then
+                .Item(1).Text = .Item(1).Text & Space(5) & "[" & gcActiveAccount.AccountName & "]" & vbTab & "Ctrl+Shift+F8"
             End If
 
             lRetval = .PopupMenu(oControl:=cButton)
@@ -657,17 +657,17 @@ ErrorHandler:
                         ' List(1) to List(3) follow the order Send, Import, Revoke used in the
                         ' AddItem calls above. Reordering those calls would attach each permission
                         ' to the wrong item.
-                        mcNextMDMenuOnlineFormsLocal.List(1).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalSendOnlineForm)
-                        mcNextMDMenuOnlineFormsLocal.List(2).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalImportOnlineForm)
-                        mcNextMDMenuOnlineFormsLocal.List(3).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalRevokeOnlineForm)
+                        mcNextMDMenuOnlineFormsLocal.Item(1).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalSendOnlineForm)
+                        mcNextMDMenuOnlineFormsLocal.Item(2).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalImportOnlineForm)
+                        mcNextMDMenuOnlineFormsLocal.Item(3).Enabled = .CheckOperation(PermPosOperation.ngCHOPatientPortalRevokeOnlineForm)
                     End With
 
                 End If
             End If
 
             ' set display name
-            If .List(1).Enabled Then
-                .List(1).Text = .List(1).Text & Space(5) & "[" & gcActivePatient.PatientName & "]" & vbTab & "Ctrl+Shift+F8"
+            If .Item(1).Enabled Then
+                .Item(1).Text = .Item(1).Text & Space(5) & "[" & gcActivePatient.PatientName & "]" & vbTab & "Ctrl+Shift+F8"
             End If
 
         End With

@@ -337,6 +337,9 @@ Partial Public Class MITAREXBizModel
         mmContractEditModPayEntry = 6
         ' The encounter-based sliding fee (modBusinessModel); no module code of its own.
         CONT_SERVICES = 7
+        ' The modules the encounter payer (139) runs contract edits for; no module code of its own.
+        EncounterPayer = 13901
+        peOther = 13902
     End Enum
 
 #End Region

@@ -38,7 +38,7 @@ Partial Class MultiEncAddInsurance
         Me.lblRecordsFound = New System.Windows.Forms.Label
         Me.imgForm = New System.Windows.Forms.PictureBox
         Me.lblPatName = New System.Windows.Forms.Label
-        Me.ctlMulti = New GalraNo.Epm.Components.UI.NGEPMHelp
+        Me.ctlMulti = New GalraNo.Epm.Components.UI.TALBETRAHelp
         CType(Me.lstEncounters, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.imgForm, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -52,7 +52,7 @@ Partial Class MultiEncAddInsurance
         Me.lstEncounters.IsSizing = False
         Me.lstEncounters.Location = New System.Drawing.Point(8, 24)
         Me.lstEncounters.Name = "lstEncounters"
-        Me.lstEncounters.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.LeftCenter
+        Me.lstEncounters.RowColTextStyle = GalraNo.Epm.Components.ListBox.AlignConstants.Left
         Me.lstEncounters.Size = New System.Drawing.Size(706, 274)
         Me.lstEncounters.TabIndex = 22
         Me.lstEncounters.UseManualScrolls = False
@@ -148,8 +148,8 @@ Partial Class MultiEncAddInsurance
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlHelp As GalraNo.Epm.Components.UI.TALBETRAHelp
     Friend WithEvents lblPatName As System.Windows.Forms.Label
-    Friend WithEvents ctlMulti As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlMulti As GalraNo.Epm.Components.UI.TALBETRAHelp
 #End Region
 End Class

@@ -210,14 +210,14 @@ ErrHandler:
 			.ColumnText(mmColumnPatType) = "Patient Type"
 			.ColumnText(mmColumnPatRespDate) = "Patient Resp Date"
 
-			.ColumnStyle(mmColumnEncID) = Epm.Components.ListBox.ListboxColumnStyle.Hidden
-			.ColumnStyle(mmColumnEncNbrSort) = Epm.Components.ListBox.ListboxColumnStyle.Hidden
-			.ColumnStyle(mmColumnEncDateSort) = Epm.Components.ListBox.ListboxColumnStyle.Hidden
-			.ColumnStyle(mmColumnPatRespDateSort) = Epm.Components.ListBox.ListboxColumnStyle.Hidden
+			.ColumnStyle(mmColumnEncID) = Epm.Components.ListBox.ColumnStylesEx.LBS_HIDE
+			.ColumnStyle(mmColumnEncNbrSort) = Epm.Components.ListBox.ColumnStylesEx.LBS_HIDE
+			.ColumnStyle(mmColumnEncDateSort) = Epm.Components.ListBox.ColumnStylesEx.LBS_HIDE
+			.ColumnStyle(mmColumnPatRespDateSort) = Epm.Components.ListBox.ColumnStylesEx.LBS_HIDE
 
-			.ColumnStyle(mmColumnEncNbr) = Epm.Components.ListBox.ListboxColumnStyle.AutoSort Or Epm.Components.ListBox.ListboxColumnStyle.NumericSort
-			.ColumnStyle(mmColumnEncBal) = Epm.Components.ListBox.ListboxColumnStyle.AutoSort Or Epm.Components.ListBox.ListboxColumnStyle.NumericSort
-			.ColumnStyle(mmColumnEncAge) = Epm.Components.ListBox.ListboxColumnStyle.AutoSort Or Epm.Components.ListBox.ListboxColumnStyle.NumericSort
+			.ColumnStyle(mmColumnEncNbr) = Epm.Components.ListBox.ColumnStylesEx.AutoSort Or Epm.Components.ListBox.ColumnStylesEx.NumericSort
+			.ColumnStyle(mmColumnEncBal) = Epm.Components.ListBox.ColumnStylesEx.AutoSort Or Epm.Components.ListBox.ColumnStylesEx.NumericSort
+			.ColumnStyle(mmColumnEncAge) = Epm.Components.ListBox.ColumnStylesEx.AutoSort Or Epm.Components.ListBox.ColumnStylesEx.NumericSort
 
 
 			.UseCheckBox(mmColumnCheck)
@@ -227,7 +227,7 @@ ErrHandler:
 			.RecalcHorizontalExtent()
 
 			.AutoRespond = False
-			.TreeLineStyle = Epm.Components.ListBox.ListboxTreeLineStyle.Text_Only
+			.TreeLineStyle = Epm.Components.ListBox.ListboxTreeLineStyle.treeNone
 			'cProv column sorting preference with the users preference
 			.CustomReorderColumns(Me.Name)
 
@@ -245,7 +245,7 @@ ErrHandler:
 		lblPatName.Text = "Patient Name:  " & msPatName
 
 		With ctlMulti
-			.Mode = GalraNo.Epm.Components.UI.NGEPMHelp.ControlMode.MultipleItemRead
+			.Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.ControlMode.MultipleItemRead
 			.HelpText = mmMultiHelp
 			.Go()
 		End With
@@ -299,7 +299,7 @@ ErrHandler:
 	Private Sub MultiEncAddInsurance_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 		If gcPlaybook Is Nothing = False Then _
-		  gcPlaybook.MMStatusMsg(Epm.Components.PlayBook.StatusMsgCalls.LoadForm, Nothing)
+		  gcPlaybook.MMStatusMsg(Epm.Components.PlayBook.StatusMsgCalls.mmStatusLoadingForm, Nothing)
 
 		' Stops the Resize handler from moving controls while setup is still running.
 		mbLoading = True
@@ -318,7 +318,7 @@ ErrHandler:
 
 		System.Windows.Forms.Cursor.Current = Cursors.Default
 		If gcPlaybook Is Nothing = False Then _
-		  gcPlaybook.MMStatusMsg(Epm.Components.PlayBook.StatusMsgCalls.FullySetup, Nothing)
+		  gcPlaybook.MMStatusMsg(Epm.Components.PlayBook.StatusMsgCalls.mmStatusReady, Nothing)
 		mbLoading = False
 
 	End Sub
@@ -388,7 +388,7 @@ ErrHandler:
                 With mclstEncounters
                     ' A header click on the check column toggles every row. Add Ins is enabled
                     ' only while at least one row is checked.
-                    If AreaType = Epm.Components.ListBox.ClickAreaConstants.coClickArea_ColumnButton And Button = VB6.MouseButtonConstants.LeftButton Then
+                    If AreaType = Epm.Components.ListBox.ListBoxAreaType.constColumn And Button = VB6.MouseButtonConstants.LeftButton Then
                         .ColumnChecked() = Not .ColumnChecked
                         If .CheckedCount <> 0 Then
                             cmdAddIns.Enabled = True
@@ -399,7 +399,7 @@ ErrHandler:
                     Else
                         ' A click elsewhere in the check column does not toggle the row but still
                         ' refreshes the Add Ins state.
-                        If AreaType = Epm.Components.ListBox.ClickAreaConstants.coClickArea_CheckBox And Button = VB6.MouseButtonConstants.LeftButton Then
+                        If AreaType = Epm.Components.ListBox.ListBoxAreaType.constText And Button = VB6.MouseButtonConstants.LeftButton Then
                             .Checked(Index) = Not .Checked(Index)
                         End If
                         If .CheckedCount <> 0 Then
@@ -413,19 +413,19 @@ ErrHandler:
             ' ascending arrow. Otherwise it sorts ascending, so clicks cycle asc, desc, asc.
             Case Is > 0
                 With mclstEncounters
-                    If AreaType = Epm.Components.ListBox.ClickAreaConstants.coClickArea_ColumnButton And Button = VB6.MouseButtonConstants.LeftButton Then
+                    If AreaType = Epm.Components.ListBox.ListBoxAreaType.constColumn And Button = VB6.MouseButtonConstants.LeftButton Then
                         If Not .ColumnPicture(ColNum) Is Nothing AndAlso .ColumnPicture(ColNum).Equals(pSortAsc) Then
                             Select Case ColNum
                                 Case mmColumnEncNbr
                                     ' Sorts on the hidden key column, so the order follows the key
                                     ' and not the displayed text.
-                                    .SortDependents(-1, mmColumnEncNbrSort, Epm.Components.ListBox.ListBoxSort.giLISTBOX_SORT_DESCENDING, False, "")
+                                    .SortDependents(-1, mmColumnEncNbrSort, Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
                                 Case mmColumnEncDate
-                                    .SortDependents(-1, mmColumnEncDateSort, Epm.Components.ListBox.ListBoxSort.giLISTBOX_SORT_DESCENDING, False, "")
+                                    .SortDependents(-1, mmColumnEncDateSort, Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
                                 Case mmColumnPatRespDate
-                                    .SortDependents(-1, mmColumnPatRespDateSort, Epm.Components.ListBox.ListBoxSort.giLISTBOX_SORT_DESCENDING, False, "")
+                                    .SortDependents(-1, mmColumnPatRespDateSort, Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
                                 Case Else
-                                    .SortDependents(-1, ColNum, Epm.Components.ListBox.ListBoxSort.giLISTBOX_SORT_DESCENDING, False, "")
+                                    .SortDependents(-1, ColNum, Epm.Components.ListBox.ListBoxSort.sortDescending, False, "")
                             End Select
                             .ColumnPicture(ColNum) = pSortDesc
                         Else
@@ -434,13 +434,13 @@ ErrHandler:
                             .ColumnPicture(miSortCol) = Nothing
                             Select Case ColNum
                                 Case mmColumnEncNbr
-                                    .SortDependents(-1, mmColumnEncNbrSort, Epm.Components.ListBox.ListBoxSort.giLISTBOX_SORT_ASCENDING, False, "")
+                                    .SortDependents(-1, mmColumnEncNbrSort, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                                 Case mmColumnEncDate
-                                    .SortDependents(-1, mmColumnEncDateSort, Epm.Components.ListBox.ListBoxSort.giLISTBOX_SORT_ASCENDING, False, "")
+                                    .SortDependents(-1, mmColumnEncDateSort, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                                 Case mmColumnPatRespDate
-                                    .SortDependents(-1, mmColumnPatRespDateSort, Epm.Components.ListBox.ListBoxSort.giLISTBOX_SORT_ASCENDING, False, "")
+                                    .SortDependents(-1, mmColumnPatRespDateSort, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                                 Case Else
-                                    .SortDependents(-1, ColNum, Epm.Components.ListBox.ListBoxSort.giLISTBOX_SORT_ASCENDING, False, "")
+                                    .SortDependents(-1, ColNum, Epm.Components.ListBox.ListBoxSort.sortAscending, False, "")
                             End Select
                             .ColumnPicture(ColNum) = pSortAsc
                             miSortCol = ColNum
@@ -548,9 +548,9 @@ ErrHandler:
 
 					With oEvents.MMSourceIDs
 						If iColumns = 1 Then
-							.Item(Epm.Components.SignificantEvents.SourceIDConstants.siSourceID_Person).ID = asData(1, 1)
+							.Item(Epm.Components.SignificantEvents.SourceIDConstants.mmSourcePersonID).ID = asData(1, 1)
 						End If
-						.Item(Epm.Components.SignificantEvents.SourceIDConstants.siSourceID_Encounter).ID = sEncounterID
+						.Item(Epm.Components.SignificantEvents.SourceIDConstants.mmSourceEncounterID).ID = sEncounterID
 					End With
 
 					oEvent = oEvents.Add(Nothing)
@@ -594,6 +594,64 @@ ErrHandler:
 		cmdAddIns.TabIndex = 1
 		cmdClose.TabIndex = 2
 
+	End Sub
+
+	''' <summary>
+	''' LOADLIST fills the list with the self-pay encounters the caller passed in SelfPayEncIDs (a
+	''' quoted, comma-separated id list), read through the business model's encounter load. Row
+	''' columns follow the mmColumn constants; the hidden sort keys are the date as yyyyMMdd and the
+	''' number padded to ten digits. No balance or patient type is loaded with an encounter, so
+	''' those columns stay empty.
+	''' </summary>
+	Private Sub SQL(ByVal sCallType As String)
+		Dim oPatient As Epm.Components.BusinessModel.MITAREXPatient = Nothing
+		Dim oEncounter As Epm.Components.BusinessModel.MITAREXEncounter = Nothing
+		Dim sRow As String
+		Dim sDate As String
+		Dim sDateSort As String
+		Dim sAge As String
+		Dim sRespSort As String
+
+		On Error GoTo ErrHandler
+
+		Select Case sCallType
+			Case "LOADLIST"
+				mclstEncounters.Clear()
+				If msSelfPayEncIds = vbNullString Then Exit Sub
+
+				oPatient = New Epm.Components.BusinessModel.MITAREXPatient
+				oPatient.PersonID = msPersonID
+				If oPatient.Encounters.Load(gcMisc.PracticeID, oPatient, msSelfPayEncIds, False, String.Empty) Then
+					For Each oEncounter In oPatient.Encounters
+						sDate = vbNullString
+						sDateSort = vbNullString
+						sAge = vbNullString
+						If Year(oEncounter.DateTime) > 1900 Then
+							sDate = Format(oEncounter.DateTime, "MM/dd/yyyy")
+							sDateSort = Format(oEncounter.DateTime, "yyyyMMdd")
+							sAge = CStr(DateDiff(DateInterval.Day, oEncounter.DateTime, Today))
+						End If
+						sRespSort = vbNullString
+						If IsDate(oEncounter.PatientResponsibilityDate) Then
+							sRespSort = Format(CDate(oEncounter.PatientResponsibilityDate), "yyyyMMdd")
+						End If
+						sRow = vbNullString & vbTab & oEncounter.EncounterID & vbTab & sDateSort & vbTab & sRespSort & vbTab & _
+							Strings.Right(New String("0"c, 10) & Trim(oEncounter.EncounterNbr), 10) & vbTab & Trim(oEncounter.EncounterNbr) & vbTab & _
+							sDate & vbTab & oEncounter.LocationName & vbTab & oEncounter.DBStatus & vbTab & vbNullString & vbTab & _
+							sAge & vbTab & vbNullString & vbTab & oEncounter.PatientResponsibilityDate
+						mclstEncounters.AddItem(sRow, -333)
+					Next oEncounter
+				End If
+		End Select
+
+ExitProc:
+		oEncounter = Nothing
+		oPatient = Nothing
+		Exit Sub
+
+ErrHandler:
+		gcMisc.MMErrorMsg(Err, "NGEPMMultiEncAddIns", "SQL")
+		GoTo ExitProc
 	End Sub
 
 #End Region

@@ -280,7 +280,7 @@ PROC_ERR:
                 .PersonID = sPersonID
                 .PayerID = sPayerID
                 .PersonPayerID = sPersonPayerID
-                .Mode = ZENREROInsurance.InsuranceMaintenanceMode.mmModeEdit
+                .Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                 .COB = CStr(1)
                 .PatientPersonID = PersonID
                 .EncounterInd = True
@@ -457,7 +457,7 @@ PROC_ERR:
                 ' Entry 0 is the "Payer Alerts" header. Messages go into entries 1 to n because
                 ' the Collection is indexed from 1.
                 .Add(Str(iList))
-                .Item(iList).BulletType = BulletTypeEnum.NoBullet
+                .Item(iList).BulletType = BulletTypeEnum.TextHeader
                 oFont = .Item(iList).HeaderFont()
                 With oFont
                     oFont = VB6.FontChangeName(oFont, "MS Sans Sarif")
@@ -482,7 +482,7 @@ PROC_ERR:
 
                 For iList = 0 To colAlertMsgs.Count - 1
                     .Add(Str(iList + 1))
-                    .Item(iList + 1).BulletType = BulletTypeEnum.Bullet
+                    .Item(iList + 1).BulletType = BulletTypeEnum.ImageBullet
                     .Item(iList + 1).TitleForeColor = Color.Red
                     .Item(iList + 1).TitleText = colAlertMsgs(iList + 1)
                     .Item(iList + 1).BulletImageName = "listalert"
@@ -528,9 +528,9 @@ PROC_ERR:
         With mclstSigEvents
             If bSortAscending Then
                 If ColNum <> 1 Then
-                    .SortDependents(-1, ColNum, ListBoxSort.Descending, False, "")
+                    .SortDependents(-1, ColNum, ListBoxSort.sortDescending, False, "")
                 Else
-                    .SortDependents(-1, 0, ListBoxSort.Descending, False, "")
+                    .SortDependents(-1, 0, ListBoxSort.sortDescending, False, "")
                 End If
                 .ColumnPicture(ColNum) = pSortDesc
                 bSortAscending = False
@@ -538,9 +538,9 @@ PROC_ERR:
                 'Remove the current sort picture
                 .ColumnPicture(miNotesSortCol) = Nothing
                 If ColNum <> 1 Then
-                    .SortDependents(-1, ColNum, ListBoxSort.Ascending, False, "")
+                    .SortDependents(-1, ColNum, ListBoxSort.sortAscending, False, "")
                 Else
-                    .SortDependents(-1, 0, ListBoxSort.Ascending, False, "")
+                    .SortDependents(-1, 0, ListBoxSort.sortAscending, False, "")
                 End If
                 .ColumnPicture(ColNum) = pSortAsc
                 miNotesSortCol = ColNum
@@ -621,7 +621,7 @@ PROC_ERR:
         'Disallow edit is false....then always allow edit
         If gcODBC.GetPracticePref(PreferenceKeyID.ARProcessPref_CaseRulesDisallowPayerSequenceEditInd, False) = False Then Return True
 
-        If gcODBC.GetPracticePref(PreferenceKeyID.ARProcessPref_ModuleCaseMgtInd, False) = True Then Return True
+        If gcODBC.GetPracticePref(PreferenceKeyID.mmCaseMgmtEnabled, False) = True Then Return True
 
         Dim mtTrans As New MITAREXTransType
         With mtTrans

@@ -26,6 +26,9 @@ Public Class ZENREROEncounterPayer
         ngEncounterPayerModeOpen = 2
         ngEncounterPayerModeLab = 3
         ngEncounterPayerModeCase = 4
+        ' The patient info bar (009) sets this before loading a patient's active insurance; Go shows
+        ' no form for it.
+        InitNoEnc = 13901
     End Enum
 
 #Region "Class Declares"
@@ -600,7 +603,7 @@ Public Class ZENREROEncounterPayer
         ' With an NGEnterprise source, the teardown block and the Misc, BizModel and PersonLookup
         ' wiring are skipped. In that case gcMisc must already be set, because nothing below
         ' creates it and later steps dereference it.
-        bUseProvided = (geSource = Epm.Components.Misc.SourceApplication.NGEnterprise)
+        bUseProvided = (geSource = Epm.Components.Misc.SourceApplication.GalraNoEnterprise)
         If Not bUseProvided Then
             If gcODBC IsNot Nothing Then
                 ' A zero Hdbc on an existing ODBC object means it holds no live connection. Every
@@ -741,7 +744,7 @@ Public Class ZENREROEncounterPayer
             ' EventSettings is built from the current Misc and ODBC, and its area code is read
             ' from practice preferences, which needs a working connection.
             gcEventsSettings = New Epm.Components.EventSettings.MITAREXEventSettings(gcMisc, gcODBC)
-            gcEventsSettings.DefaultAreaCode = gcODBC.GetPracticePref(Epm.Components.App.PreferenceKeyID.PracticeInfo_PhoneAreacode)
+            gcEventsSettings.DefaultAreaCode = gcODBC.GetPracticePref(Epm.Components.App.PreferenceKeyID.mmDefAreaCode)
             mbDestroyEventSettings = True
         End If
 

@@ -86,6 +86,99 @@ Partial Friend Class frmEncounterPayer
 		ngEligStatus
 	End Enum
 
+	' ZENREROInsurance.Status after a cancelled maintenance (the 3006 its form sets on cancel).
+	Private Const INSSTAT_CANCEL As Short = 3006
+
+	' Another version's relations list columns and the insurance maintenance tabs lstRelations_ItemClick
+	' opens for them. This version's list (RelationsColumns) has none of these columns and
+	' ZENREROInsurance.RelationsColumns none of these tabs, so they take numbers no column has.
+	Private Const SubscriberName As Short = 13902
+	Private Const InsurancePriority As Short = 13903
+	Private Const EffectiveDate As Short = 13904
+	Private Const Classification As Short = 13905
+	Private Const PayNetEDIPayer As Short = 13906
+	Private Const ProviderNumber As Short = 13907
+	Private Const IDDate As Short = 13908
+	Private Const BillTo As Short = 13909
+	Private Const ngInsuredRelationsTab As Integer = 13910
+	Private Const ngInsurancePriority As Integer = 13911
+	Private Const ngEffDates As Integer = 13912
+	Private Const ngClassificationTab As Integer = 13913
+	Private Const ngPayNetEDIPayerTab As Integer = 13914
+	Private Const ngProviderNumberTab As Integer = 13915
+	Private Const ngID_Tab As Integer = 13916
+	Private Const ngInsuredOtherDemosTab As Integer = 13917
+
+	' Another version's names for the relations list columns (frmEncounterPayer.7 sets them up). The
+	' titled ones are the columns SQL(ngAllRelations) fills as RelationsColumns: the name, policy number
+	' and the marker columns 5, 7, 22, 28, 33 and 35 (card, detail, benefit, auth, referral, eligibility).
+	' The rest are the hidden columns, by meaning where RelationsColumns has one.
+	Private Enum eRelColumns
+		payer = 0
+		birth_date = RelationsColumns.ngDOB
+		group_nbr = RelationsColumns.ngPolicyNbr
+		start_date = RelationsColumns.ngPolicyEffDate
+		end_date = RelationsColumns.ngPolicyExpDate
+		person_id = RelationsColumns.ngCardId
+		detailDescription = RelationsColumns.ngCardDate
+		error_message = RelationsColumns.ngDetail2
+		person_payer_id = RelationsColumns.ngmedicalcovind
+		client_nbr = RelationsColumns.ngdentalcovind
+		payr_line_cnt = RelationsColumns.ngprescovind
+		address_line_cnt = RelationsColumns.ngeyecovind
+		patient_relationship = RelationsColumns.ngworkcompcovind
+		first_name = RelationsColumns.nginscardfname
+		middle_initial = RelationsColumns.nginscardmname
+		last_name = RelationsColumns.nginscardlname
+		suborder = RelationsColumns.nginscardsuffix
+		social_security_nbr = RelationsColumns.ngoverridedob
+		insured_street_line1 = RelationsColumns.ngrtsoverride
+		insured_street_line2 = RelationsColumns.ngMSPCode
+		insured_street_line3 = RelationsColumns.ngTPLCode
+		insured_street_line4 = RelationsColumns.ngPlanCode
+		BENEFIT_DESCR = RelationsColumns.ngBenefitID
+		financial_cls = RelationsColumns.ngFinancialID
+		insured_city = RelationsColumns.ngAuthCode
+		insured_state = RelationsColumns.ngAuthEffDate
+		insured_zipcode = RelationsColumns.ngAuthExpDate
+		insured_phone_nbr = RelationsColumns.ngAuthCodeId
+		PAYER_AUTH = RelationsColumns.ngAuthInd
+		person_insured_id = RelationsColumns.ngRefCode
+		group_name = RelationsColumns.ngRefEffDate
+		insured_sex = RelationsColumns.ngRefExpDate
+		insured_employer = RelationsColumns.ngRefCodeId
+		PAYER_REFER = RelationsColumns.ngRefInd
+		insured_employer_phone = RelationsColumns.ngInquiryType
+		eVerify = RelationsColumns.ngEligSubmitNbr
+		payer_type = RelationsColumns.ngEligReqDate
+		authoritative_party = RelationsColumns.ngEligStatus
+	End Enum
+
+	' The payers list columns in the order the Add button fills a row (frmEncounterPayer): payer id, person
+	' id, person payer id, three empty, the payer text, insured name, relationship, then the copay.
+	Private Enum ePayerColumns
+		transType = 0
+		transId
+		transNew
+		transSave
+		tableRef
+		DR
+		PayerName
+		InsuredName
+		patRelationship
+		PrimaryKey
+	End Enum
+
+	' The significant events list columns as GetSigEvents fills them (row text, then cells 1 to 5).
+	Private Enum SigEvCols
+		tranType = 0
+		createdate
+		description
+		user
+		prevalue
+		postValue
+	End Enum
+
 	Private Enum SQLDataColumns
 		PAYER_PersonID = 1
 		PAYER_LNAME

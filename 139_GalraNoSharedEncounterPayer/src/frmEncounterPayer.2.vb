@@ -203,13 +203,13 @@ ErrHandler:
             ctlHelpLab.Visible = False
         End If
 
-        gcPlaybook.MMStatusMsg(PBWNoCalls, vbNullString)
+        gcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady, vbNullString)
         miNextFlow = EPMWindowConstants.lEPMNoWindow
 
         Cursor.Current = Cursors.Default
 
         'Process insurance master alert
-        If (mbCalledFromCheckIn And gcODBC.GetPracticePref(PreferenceKeyID.pkShowPayerMasterAlertAtCheckinCheckout, False)) Or (mbCalledFromCheckOut And gcODBC.GetPracticePref(PreferenceKeyID.pkShowPayerMasterAlertAtCheckOut, False)) Then
+        If (mbCalledFromCheckIn And gcODBC.GetPracticePref(PreferenceKeyID.mmAlertsPayerCheckin, False)) Or (mbCalledFromCheckOut And gcODBC.GetPracticePref(PreferenceKeyID.mmAlertsPayerCheckout, False)) Then
             ShowPayerMasterAlert(msEncounterID)
         End If
 
@@ -442,14 +442,14 @@ ErrHandler:
         'Add a item to the souceIDs collection
         With bcEvents.MMSourceIDs
             ' Both source IDs are set so the event is tied to the person and the encounter.
-            .Item(SourceIDConstants.ngSourceIDPerson).ID = msPersonID
-            .Item(SourceIDConstants.ngSourceIDPatientEncounter).ID = msEncounterID
+            .Item(SourceIDConstants.mmSourcePersonID).ID = msPersonID
+            .Item(SourceIDConstants.mmSourceEncounterID).ID = msEncounterID
         End With
 
         bcEvent = bcEvents.Add(Nothing)
 
         With bcEvent
-            .ID = EventIDConstants.ngEventReorderEncounterInsurance
+            .ID = EventIDConstants.mmCOBReordered
             .PracticeID = gcMisc.PracticeID
             .EnterpriseID = gcMisc.EnterpriseID
             ' GetEncNbr gives "n/a" when no encounter row matches.
@@ -600,7 +600,7 @@ ErrHandler:
             mbAutoFlow = False
             If miNextFlow > 0 Then
                 With gcPlaybook
-                    .MMPostMessage(QBCalls.gclNGFlowNextFlow, Me, New Object() {(miNextFlow)})
+                    .MMPostMessage(QBCalls.mmWRAutoFlowNextFlow, Me, New Object() {(miNextFlow)})
                 End With
             End If
             miNextFlow = EPMWindowConstants.lEPMNoWindow

@@ -174,7 +174,7 @@ ErrorHandler:
             m_iResp = gcMisc.Process(gcODBC.DBTransSingle(mvarData, mtTranType, Nothing))
             '16569 - Add the speller message
             ms_NoteTemplatePayer = mtTranType.Sql
-            gcPlaybook.MMPostMessage(QBCalls.s_NotesResp, Nothing, _
+            gcPlaybook.MMPostMessage(QBCalls.mmWRAddMSWordNote, Nothing, _
                     msEncounterID, _
                     msPersonID, _
                     lblPatName.Text, _
@@ -327,9 +327,9 @@ ErrorHandler:
                     mtTrans.Where = "WHERE person_payer_id = '" & SqlString(sPayerPerID) & "'" &
                                     " AND practice_id = '" & SqlString(gcMisc.PracticeID) & "'"
                     'cannot use MMLoadTransArray because Cancels won't format data as expected.
-                    mtTrans.FormatCol(1) = TransTypeFormat.DefaultFormat        'maintain this type of transtype
-                    mtTrans.FormatCol(2) = TransTypeFormat.DefaultFormat        'maintain this type of transtype
-                    mtTrans.FormatCol(3) = TransTypeFormat.DefaultFormat        'maintain this type of transtype 
+                    mtTrans.FormatCol(1) = TransTypeFormat.mmFormatText        'maintain this type of transtype
+                    mtTrans.FormatCol(2) = TransTypeFormat.mmFormatText        'maintain this type of transtype
+                    mtTrans.FormatCol(3) = TransTypeFormat.mmFormatText        'maintain this type of transtype 
 
                     ' With an override in masSQLData, these loads go to msData so the override row
                     ' is not overwritten.
@@ -346,10 +346,10 @@ ErrorHandler:
                         mtTrans.Columns = "copay_amt, copay_percent, copay_type, deductible_amt, precert_ind, verify_ind, notify_ind "
                         mtTrans.Table = "person_payer"
                         mtTrans.Where = "WHERE person_payer_id = '" & SqlString(sPayerPerID) & "'"
-                        mtTrans.FormatCol(1) = TransTypeFormat.DefaultFormat        'maintain this type of transtype
-                        mtTrans.FormatCol(2) = TransTypeFormat.DefaultFormat        'maintain this type of transtype
-                        mtTrans.FormatCol(3) = TransTypeFormat.DefaultFormat        'maintain this type of transtype
-                        mtTrans.FormatCol(4) = TransTypeFormat.DefaultFormat        'maintain this type of transtype
+                        mtTrans.FormatCol(1) = TransTypeFormat.mmFormatText        'maintain this type of transtype
+                        mtTrans.FormatCol(2) = TransTypeFormat.mmFormatText        'maintain this type of transtype
+                        mtTrans.FormatCol(3) = TransTypeFormat.mmFormatText        'maintain this type of transtype
+                        mtTrans.FormatCol(4) = TransTypeFormat.mmFormatText        'maintain this type of transtype
                         If bSpecCopayExists Then
                             lRtn = gcMisc.Process(gcODBC.DBLoadArray(mtTrans, msData, miNumCols, mlNumRows))
                         Else

@@ -183,7 +183,7 @@ er_MMGetEncounterCopay:
         lbOkToContinueCOB = True
         ' The practice default release is read once, before the loop, and reused for every payer
         ' with a blank release code.
-        lsReleaseOfInfotoUpdate = Trim(gcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.EncounterDefaultRelease, False)) 'TFS 1782 add
+        lsReleaseOfInfotoUpdate = Trim(gcODBC.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmDefReleaseOfInfo, False)) 'TFS 1782 add
 
         liNewCOB = 0
         With mclsEncounterPayers
@@ -330,20 +330,20 @@ er_UpdatePersonPayer:
             .Vars(11) = String.Empty
             .Vars(12) = String.Empty
 
-            .VarFormat(1) = MITAREXTransTypeFormatSTRING
-            .VarFormat(2) = MITAREXTransTypeFormatSTRING
-            .VarFormat(3) = MITAREXTransTypeFormatSTRING
-            .VarFormat(4) = MITAREXTransTypeFormatSTRING
-            .VarFormat(5) = MITAREXTransTypeFormatSTRING
-            .VarFormat(6) = MITAREXTransTypeFormatSTRING
-            .VarFormat(7) = MITAREXTransTypeFormatSTRING
-            .VarFormat(8) = MITAREXTransTypeFormatSTRING
-            .VarFormat(9) = MITAREXTransTypeFormatSTRING
-            .VarFormat(10) = MITAREXTransTypeFormatSTRING
-            .VarFormat(11) = MITAREXTransTypeFormatSTRING
-            .VarFormat(12) = MITAREXTransTypeFormatSTRING
+            .VarFormat(1) = TransTypeFormat.mmFormatText
+            .VarFormat(2) = TransTypeFormat.mmFormatText
+            .VarFormat(3) = TransTypeFormat.mmFormatText
+            .VarFormat(4) = TransTypeFormat.mmFormatText
+            .VarFormat(5) = TransTypeFormat.mmFormatText
+            .VarFormat(6) = TransTypeFormat.mmFormatText
+            .VarFormat(7) = TransTypeFormat.mmFormatText
+            .VarFormat(8) = TransTypeFormat.mmFormatText
+            .VarFormat(9) = TransTypeFormat.mmFormatText
+            .VarFormat(10) = TransTypeFormat.mmFormatText
+            .VarFormat(11) = TransTypeFormat.mmFormatText
+            .VarFormat(12) = TransTypeFormat.mmFormatText
 
-            .Signature = MITAREXTransTypeSIGNATUREYES
+            .Signature = SignatureFormat.mmSigPartial
         End With
         Dim iRows As Short
         Dim tTransArray() As Object

@@ -56,7 +56,7 @@ Partial Friend Class frmEncounterPayer
                     .Table = "person"
                     .Columns = "first_name,middle_name,last_name"
                     .Where = "where person_id = '" & sPersonIDSql & "'"
-                    .FormatCol(1) = TransTypeFormat.FormatName
+                    .FormatCol(1) = TransTypeFormat.mmFormatFullName
                     moTrans(1) = lblPatName
                 End With
                 ' DBTransSingle writes the formatted name into lblPatName through moTrans(1). The
@@ -94,7 +94,7 @@ Partial Friend Class frmEncounterPayer
                         sWhere = sWhere & "(per.person_id = ep.Insured_person_id) AND ep.person_id = ep.Insured_person_id) "
 
                         .Where = sWhere
-                        .FormatCol(8) = TransTypeFormat.FormatPhone
+                        .FormatCol(8) = TransTypeFormat.mmFormatPhone
                         ' ORDER BY 4 sorts by ep.COB, so list row 0 is the payer with the lowest
                         ' COB value.
                         .OrderBy = "ORDER BY 4"
@@ -119,7 +119,7 @@ Partial Friend Class frmEncounterPayer
                         sWhere = sWhere & "(per.person_id = ep.Insured_person_id) AND ep.person_id = ep.Insured_person_id) "
 
                         .Where = sWhere
-                        .FormatCol(8) = TransTypeFormat.FormatPhone
+                        .FormatCol(8) = TransTypeFormat.mmFormatPhone
                         .OrderBy = "ORDER BY 4"
                     End With
                     iRtn = gcMisc.Process(gcODBC.DBTransMulti(lstPayers, mtTrans, miNumCols, mlNumRows))
@@ -141,9 +141,9 @@ Partial Friend Class frmEncounterPayer
                     .Columns = "enc_id"
                     ' Optical counts encounters with optical_ind = 'Y'. Billing and every other
                     ' source count billable_ind = 'Y'.
-                    If geSource = SourceApplication.Billing Then
+                    If geSource = SourceApplication.ngSourceEPM Then
                         .Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and person_id = '" & sPersonIDSql & "' and billable_ind = 'Y'"
-                    ElseIf geSource = SourceApplication.Optical Then
+                    ElseIf geSource = SourceApplication.ngSourceOptik Then
                         .Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and person_id = '" & sPersonIDSql & "' and optical_ind = 'Y'"
                     Else
                         .Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and person_id = '" & sPersonIDSql & "' and billable_ind = 'Y'"
@@ -281,19 +281,19 @@ Partial Friend Class frmEncounterPayer
                         .OrderBy = "Order by 2,3,4,11 Desc,12,7"
 
                         'DE7615
-                        .FormatCol(14) = TransTypeFormat.FormatDate
+                        .FormatCol(14) = TransTypeFormat.mmFormatDate
                         ' FormatCol indexes are 1-based result positions: 14 date_of_birth, 16
                         ' policy_eff_date, 19 card image timestamp, 38 and 39 authorization dates,
                         ' 43 and 44 referral dates, 49 eligibility timestamp. Moving a column in
                         ' the select list requires moving these too.
-                        .FormatCol(16) = TransTypeFormat.FormatDate
-                        .FormatCol(19) = TransTypeFormat.FormatTimestampToDate
+                        .FormatCol(16) = TransTypeFormat.mmFormatDate
+                        .FormatCol(19) = TransTypeFormat.mmFormatDateTimeDate
 
-                        .FormatCol(38) = TransTypeFormat.FormatDate
-                        .FormatCol(39) = TransTypeFormat.FormatDate
-                        .FormatCol(43) = TransTypeFormat.FormatDate
-                        .FormatCol(44) = TransTypeFormat.FormatDate
-                        .FormatCol(49) = TransTypeFormat.FormatTimestampToDate
+                        .FormatCol(38) = TransTypeFormat.mmFormatDate
+                        .FormatCol(39) = TransTypeFormat.mmFormatDate
+                        .FormatCol(43) = TransTypeFormat.mmFormatDate
+                        .FormatCol(44) = TransTypeFormat.mmFormatDate
+                        .FormatCol(49) = TransTypeFormat.mmFormatDateTimeDate
 
                     End With
                 Else
@@ -376,15 +376,15 @@ Partial Friend Class frmEncounterPayer
                         .OrderBy = "Order by 2,3,4,11 Desc,12,7"
 
                         'DE7615
-                        .FormatCol(14) = TransTypeFormat.FormatDate
-                        .FormatCol(16) = TransTypeFormat.FormatDate
-                        .FormatCol(19) = TransTypeFormat.FormatTimestampToDate
+                        .FormatCol(14) = TransTypeFormat.mmFormatDate
+                        .FormatCol(16) = TransTypeFormat.mmFormatDate
+                        .FormatCol(19) = TransTypeFormat.mmFormatDateTimeDate
 
-                        .FormatCol(38) = TransTypeFormat.FormatDate
-                        .FormatCol(39) = TransTypeFormat.FormatDate
-                        .FormatCol(43) = TransTypeFormat.FormatDate
-                        .FormatCol(44) = TransTypeFormat.FormatDate
-                        .FormatCol(49) = TransTypeFormat.FormatTimestampToDate
+                        .FormatCol(38) = TransTypeFormat.mmFormatDate
+                        .FormatCol(39) = TransTypeFormat.mmFormatDate
+                        .FormatCol(43) = TransTypeFormat.mmFormatDate
+                        .FormatCol(44) = TransTypeFormat.mmFormatDate
+                        .FormatCol(49) = TransTypeFormat.mmFormatDateTimeDate
                     End With
                 End If
 
@@ -414,18 +414,18 @@ Partial Friend Class frmEncounterPayer
                     End If
                     For iIdx = 1 To mlNumRows
 
-                        ' Builds the item key as NEW_LINE-separated fields: display name,
+                        ' Builds the item key as vbLf-separated fields: display name,
                         ' "Patient", payer id, person id, expiration date, employer id, person
                         ' payer id, employer name, and the own/employer flag. The order matters
                         ' because the duplicate check below compares parsed parts of this key.
-                        sRelKey = RTrim(masSQLData(2, iIdx)) & ", " & RTrim(masSQLData(3, iIdx)) & " " & RTrim(masSQLData(4, iIdx)) & NEW_LINE
-                        sRelKey = sRelKey & "Patient" & NEW_LINE
-                        sRelKey = sRelKey & RTrim(masSQLData(6, iIdx)) & NEW_LINE
-                        sRelKey = sRelKey & RTrim(masSQLData(1, iIdx)) & NEW_LINE
-                        sRelKey = sRelKey & RTrim(masSQLData(8, iIdx)) & NEW_LINE
-                        sRelKey = sRelKey & RTrim(masSQLData(9, iIdx)) & NEW_LINE
-                        sRelKey = sRelKey & RTrim(masSQLData(13, iIdx)) & NEW_LINE
-                        sRelKey = sRelKey & RTrim(masSQLData(10, iIdx)) & NEW_LINE
+                        sRelKey = RTrim(masSQLData(2, iIdx)) & ", " & RTrim(masSQLData(3, iIdx)) & " " & RTrim(masSQLData(4, iIdx)) & vbLf
+                        sRelKey = sRelKey & "Patient" & vbLf
+                        sRelKey = sRelKey & RTrim(masSQLData(6, iIdx)) & vbLf
+                        sRelKey = sRelKey & RTrim(masSQLData(1, iIdx)) & vbLf
+                        sRelKey = sRelKey & RTrim(masSQLData(8, iIdx)) & vbLf
+                        sRelKey = sRelKey & RTrim(masSQLData(9, iIdx)) & vbLf
+                        sRelKey = sRelKey & RTrim(masSQLData(13, iIdx)) & vbLf
+                        sRelKey = sRelKey & RTrim(masSQLData(10, iIdx)) & vbLf
                         sRelKey = sRelKey & RTrim(masSQLData(11, iIdx))
 
                         bFound = False
@@ -434,7 +434,7 @@ Partial Friend Class frmEncounterPayer
                             ' matches any existing item's key. The loop starts at 1 to skip the
                             ' Patient folder. bFound is never cleared inside the loop, so one
                             ' match is enough.
-                            If gcMisc.StringParse(sRelKey, NEW_LINE, 1, 7) = gcMisc.StringParse(mclstRelations.ItemDataString(iParentIdx, Nothing), NEW_LINE, 1, 7) Then
+                            If gcMisc.StringParse(sRelKey, vbLf, 1, 7) = gcMisc.StringParse(mclstRelations.ItemDataString(iParentIdx, Nothing), vbLf, 1, 7) Then
                                 bFound = True
                             End If
                         Next iParentIdx
@@ -453,7 +453,7 @@ Partial Friend Class frmEncounterPayer
                         ' The 'Y' suffix is appended only after the duplicate comparison, so it
                         ' never takes part in matching. It is stored with the item.
                         If masSQLData(14, iIdx) = "Y" Then
-                            sRelKey = sRelKey & NEW_LINE & "Y"
+                            sRelKey = sRelKey & vbLf & "Y"
                         End If
 
                         With mclstRelations
@@ -536,7 +536,7 @@ Partial Friend Class frmEncounterPayer
                             ' column 5.
                             If Trim(masSQLData(18, iIdx)) = "Y" Then
                                 .CellPicture(iIdx, 5, Nothing) = pLeaf
-                                .CellPictureAlign(iIdx, 5, Nothing) = PictureHAlignments.hPicCenter
+                                .CellPictureAlign(iIdx, 5, Nothing) = PictureHAlignments.Center
                             End If
 
                             ' Any coverage flag in 20-24 or the RTS flag in 30 set to 'Y', or any
@@ -559,7 +559,7 @@ Partial Friend Class frmEncounterPayer
                                 Trim(masSQLData(33, iIdx)) <> vbNullString Then
 
                                 .CellPicture(iIdx, 7, Nothing) = pLeaf
-                                .CellPictureAlign(iIdx, 7, Nothing) = PictureHAlignments.hPicCenter
+                                .CellPictureAlign(iIdx, 7, Nothing) = PictureHAlignments.Center
 
                             End If
 
@@ -568,7 +568,7 @@ Partial Friend Class frmEncounterPayer
                             ' than 'N' marks column 22.
                             If Trim(masSQLData(34, iIdx)) <> "N" Or Trim(masSQLData(35, iIdx)) <> "N" Then
                                 .CellPicture(iIdx, 22, Nothing) = pLeaf
-                                .CellPictureAlign(iIdx, 22, Nothing) = PictureHAlignments.hPicCenter
+                                .CellPictureAlign(iIdx, 22, Nothing) = PictureHAlignments.Center
                             End If
 
                             ' Field 40 is the latest non-referral authorization id and field 41 is
@@ -577,7 +577,7 @@ Partial Friend Class frmEncounterPayer
                             If Trim(masSQLData(40, iIdx)) <> vbNullString And _
                                Trim(masSQLData(41, iIdx)) = "N" Then
                                 .CellPicture(iIdx, 28, Nothing) = pLeaf
-                                .CellPictureAlign(iIdx, 28, Nothing) = PictureHAlignments.hPicCenter
+                                .CellPictureAlign(iIdx, 28, Nothing) = PictureHAlignments.Center
                             End If
 
                             ' Fields 45 and 46 come from the latest referral row (referral_ind
@@ -585,7 +585,7 @@ Partial Friend Class frmEncounterPayer
                             If Trim(masSQLData(45, iIdx)) <> vbNullString And _
                                Trim(masSQLData(46, iIdx)) = "Y" Then
                                 .CellPicture(iIdx, 33, Nothing) = pLeaf
-                                .CellPictureAlign(iIdx, 33, Nothing) = PictureHAlignments.hPicCenter
+                                .CellPictureAlign(iIdx, 33, Nothing) = PictureHAlignments.Center
                             End If
 
                             ' Field 47 is the inquiry type of the latest successful eligibility
@@ -593,7 +593,7 @@ Partial Friend Class frmEncounterPayer
                             ' is empty and column 35 stays blank.
                             If Trim(masSQLData(47, iIdx)) <> vbNullString Then
                                 .CellPicture(iIdx, 35, Nothing) = pLeaf
-                                .CellPictureAlign(iIdx, 35, Nothing) = PictureHAlignments.hPicCenter
+                                .CellPictureAlign(iIdx, 35, Nothing) = PictureHAlignments.Center
                             End If
 
                         End With
@@ -714,15 +714,15 @@ Partial Friend Class frmEncounterPayer
                         .OrderBy = "Order by 2,3,4,11 Desc,12,7"
 
                         'DE7615
-                        .FormatCol(14) = TransTypeFormat.FormatDate
-                        .FormatCol(16) = TransTypeFormat.FormatDate
-                        .FormatCol(19) = TransTypeFormat.FormatTimestampToDate
+                        .FormatCol(14) = TransTypeFormat.mmFormatDate
+                        .FormatCol(16) = TransTypeFormat.mmFormatDate
+                        .FormatCol(19) = TransTypeFormat.mmFormatDateTimeDate
 
-                        .FormatCol(38) = TransTypeFormat.FormatDate
-                        .FormatCol(39) = TransTypeFormat.FormatDate
-                        .FormatCol(43) = TransTypeFormat.FormatDate
-                        .FormatCol(44) = TransTypeFormat.FormatDate
-                        .FormatCol(49) = TransTypeFormat.FormatTimestampToDate
+                        .FormatCol(38) = TransTypeFormat.mmFormatDate
+                        .FormatCol(39) = TransTypeFormat.mmFormatDate
+                        .FormatCol(43) = TransTypeFormat.mmFormatDate
+                        .FormatCol(44) = TransTypeFormat.mmFormatDate
+                        .FormatCol(49) = TransTypeFormat.mmFormatDateTimeDate
                     End With
                 Else
 
@@ -815,16 +815,16 @@ Partial Friend Class frmEncounterPayer
                         .OrderBy = "Order by 2,3,4,11 Desc,12,7"
 
                         'DE7615
-                        .FormatCol(14) = TransTypeFormat.FormatDate
-                        .FormatCol(16) = TransTypeFormat.FormatDate
+                        .FormatCol(14) = TransTypeFormat.mmFormatDate
+                        .FormatCol(16) = TransTypeFormat.mmFormatDate
 
-                        .FormatCol(19) = TransTypeFormat.FormatTimestampToDate
+                        .FormatCol(19) = TransTypeFormat.mmFormatDateTimeDate
 
-                        .FormatCol(38) = TransTypeFormat.FormatDate
-                        .FormatCol(39) = TransTypeFormat.FormatDate
-                        .FormatCol(43) = TransTypeFormat.FormatDate
-                        .FormatCol(44) = TransTypeFormat.FormatDate
-                        .FormatCol(49) = TransTypeFormat.FormatTimestampToDate
+                        .FormatCol(38) = TransTypeFormat.mmFormatDate
+                        .FormatCol(39) = TransTypeFormat.mmFormatDate
+                        .FormatCol(43) = TransTypeFormat.mmFormatDate
+                        .FormatCol(44) = TransTypeFormat.mmFormatDate
+                        .FormatCol(49) = TransTypeFormat.mmFormatDateTimeDate
                     End With
                 End If
 

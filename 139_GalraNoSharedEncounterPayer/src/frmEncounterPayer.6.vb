@@ -103,33 +103,33 @@ Partial Friend Class frmEncounterPayer
                     End If
                     ' In a one-line If, both statements after the colon run only when the test
                     ' holds.
-                    If Trim(masSQLData(18, iRow)) = "Y" Then c.CellPicture(lLocalRow, COLUMN_BASE + 5, vbNullString) = pLeaf : c.CellPictureAlign(lLocalRow, COLUMN_BASE + 5, vbNullString) = PictureHAlignments.picHCenter
+                    If Trim(masSQLData(18, iRow)) = "Y" Then c.CellPicture(lLocalRow, COLUMN_BASE + 5, vbNullString) = pLeaf : c.CellPictureAlign(lLocalRow, COLUMN_BASE + 5, vbNullString) = PictureHAlignments.Center
 
                     ' Fields 20 to 24 and 30 count only as "Y"; fields 25 to 29 and 31 to 33 count
                     ' when non-blank. Any one of them sets the icon.
                     If Trim(masSQLData(20, iRow)) = "Y" Or Trim(masSQLData(21, iRow)) = "Y" Or Trim(masSQLData(22, iRow)) = "Y" Or Trim(masSQLData(23, iRow)) = "Y" Or Trim(masSQLData(24, iRow)) = "Y" Or Trim(masSQLData(25, iRow)) <> vbNullString Or Trim(masSQLData(26, iRow)) <> vbNullString Or Trim(masSQLData(27, iRow)) <> vbNullString Or Trim(masSQLData(28, iRow)) <> vbNullString Or Trim(masSQLData(29, iRow)) <> vbNullString Or Trim(masSQLData(30, iRow)) = "Y" Or Trim(masSQLData(32, iRow)) <> vbNullString Or Trim(masSQLData(31, iRow)) <> vbNullString Or Trim(masSQLData(33, iRow)) <> vbNullString Then
                         c.CellPicture(lLocalRow, COLUMN_BASE + 7, vbNullString) = pLeaf
-                        c.CellPictureAlign(lLocalRow, COLUMN_BASE + 7, vbNullString) = PictureHAlignments.picHCenter
+                        c.CellPictureAlign(lLocalRow, COLUMN_BASE + 7, vbNullString) = PictureHAlignments.Center
                     End If
 
                     ' A blank field also counts as not "N", so the icon shows unless both are
                     ' exactly "N".
                     If Trim(masSQLData(34, iRow)) <> "N" Or Trim(masSQLData(35, iRow)) <> "N" Then
-                        c.CellPicture(lLocalRow, COLUMN_BASE + 22, vbNullString) = pLeaf : c.CellPictureAlign(lLocalRow, COLUMN_BASE + 22, vbNullString) = PictureHAlignments.picHCenter
+                        c.CellPicture(lLocalRow, COLUMN_BASE + 22, vbNullString) = pLeaf : c.CellPictureAlign(lLocalRow, COLUMN_BASE + 22, vbNullString) = PictureHAlignments.Center
                     End If
 
                     ' This needs field 41 to be exactly "N", so a blank 41 shows no icon.
                     If Trim(masSQLData(40, iRow)) <> vbNullString And Trim(masSQLData(41, iRow)) = "N" Then
-                        c.CellPicture(lLocalRow, COLUMN_BASE + 28, vbNullString) = pLeaf : c.CellPictureAlign(lLocalRow, COLUMN_BASE + 28, vbNullString) = PictureHAlignments.picHCenter
+                        c.CellPicture(lLocalRow, COLUMN_BASE + 28, vbNullString) = pLeaf : c.CellPictureAlign(lLocalRow, COLUMN_BASE + 28, vbNullString) = PictureHAlignments.Center
                     End If
 
                     If Trim(masSQLData(45, iRow)) <> vbNullString And Trim(masSQLData(46, iRow)) = "Y" Then
-                        c.CellPicture(lLocalRow, COLUMN_BASE + 33, vbNullString) = pLeaf : c.CellPictureAlign(lLocalRow, COLUMN_BASE + 33, vbNullString) = PictureHAlignments.picHCenter
+                        c.CellPicture(lLocalRow, COLUMN_BASE + 33, vbNullString) = pLeaf : c.CellPictureAlign(lLocalRow, COLUMN_BASE + 33, vbNullString) = PictureHAlignments.Center
                     End If
 
                     If Trim(masSQLData(47, iRow)) <> vbNullString Then
                         c.CellPicture(lLocalRow, COLUMN_BASE + 35, vbNullString) = pLeaf
-                        c.CellPictureAlign(lLocalRow, COLUMN_BASE + 35, vbNullString) = PictureHAlignments.picHCenter
+                        c.CellPictureAlign(lLocalRow, COLUMN_BASE + 35, vbNullString) = PictureHAlignments.Center
                     End If
                     ' The duplicate scan in later calls compares against this stored key.
                     c.ItemDataString(lLocalRow, vbNullString) = sBuffer

@@ -85,7 +85,7 @@ Partial Friend Class frmEncounterPayer
 				.AddItem("New In&surance...", 0, True, True)
 				.Item(8).enabled = (True)
 
-				If Mode <> ePayerMode.Inquiry Then
+				If Mode <> mmModeLab Then
 					.AddItem("&CMN...", 0, True, True)
 					.Item(9).enabled = Not (mclstRelations.ItemLevel(i) = 0)
 				End If
@@ -113,7 +113,7 @@ Partial Friend Class frmEncounterPayer
 					' Open Relationship's or Patient's Demographic Info
 					With gcPersonLookup
 						.Clear()
-						.Mode = SearchMode.InsuranceRelation
+						.Mode = SearchMode.ngSearchInsured
 						If mclstRelations.ItemLevel(i) = 0 Then
 							' Person rows (level 0) carry the person id in field 1, and insurance
 							' rows carry it in field 4.
@@ -149,7 +149,7 @@ Partial Friend Class frmEncounterPayer
 						.PatientPersonID = msPersonID
 						.EncounterInd = True
 						.EncounterID = msEncounterID
-						.Mode = ZENREROInsurance.InsuranceMaintenanceMode.Modify
+						.Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
 						.SourceApp = geSource
 						.Go()
 						If .Status = 3011 Then
@@ -176,7 +176,7 @@ Partial Friend Class frmEncounterPayer
 					' Create New Person
 					With gcPersonLookup
 						.Clear()
-						.Mode = SearchMode.AddPatient '- 3
+						.Mode = SearchMode.ngSearchNewPatient '- 3
 						.PatientPersonID = msPersonID
 						.PersonID = Nothing
 						' A source of 0 or an empty string falls back to DORVIVIA.
@@ -192,7 +192,7 @@ Partial Friend Class frmEncounterPayer
 					' Add insurance to the splist and open insurance maint to add or reactive
 					With gcInsurance
 						.Clear()
-						.Mode = ZENREROInsurance.InsuranceMaintenanceMode.Add '- 3
+						.Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceNew '- 3
 						If i = 0 Then
 							sPayerName = msPatName
 						ElseIf mclstRelations.ItemLevel(i) = 0 Then
@@ -218,7 +218,7 @@ Partial Friend Class frmEncounterPayer
 
 							' Searches from row i for the payer just added. When it is not found
 							' after a 3011 status, the insurance already exists but is inactive.
-							nRc = lstRelations.FindString(i, QBSearch.EQUAL, .PayerName)
+							nRc = lstRelations.FindString(i, 0, .PayerName)
 							If nRc = -1 Then
 								If .Status = 3011 Then
 									gcMisc.ShowMessageBox(.PayerName & " already exists for this person but is inactive." & vbNewLine & "To reactivate, select the insurance from the people lookup screen.", vbInformation, "")
@@ -226,7 +226,7 @@ Partial Friend Class frmEncounterPayer
 							Else
 								With lstRelations
 									.ListIndex = nRc
-									.set_Selected(.ListIndex, True)
+									.Selected(.ListIndex) = True
 									.Focus()
 								End With
 								' If no insurance has been moved into the payer list yet, the one
@@ -304,7 +304,7 @@ BuildMenu_Error:
 			cmdFlow.TextAlign = Drawing.ContentAlignment.MiddleLeft
 
 			'"Insurance Verified" is checked only from PreEncounter
-			If mbCalledFromCheckOut And gcODBC.GetPracticePref(EncounterCheckOut) Then
+			If mbCalledFromCheckOut And gcODBC.GetPracticePref(PreferenceKeyID.RequireInsVerification) Then
 				lblInsVerified.Visible = True
 				cboInsVerified.Visible = True
 				' These offsets are in pixels, unlike the twip gaps above.
@@ -346,71 +346,71 @@ BuildMenu_Error:
 			.Cell3D = True
 			.MMMisc = gcMisc
 			.MMODBC = gcODBC
-			.ColHeaderAppearance = ListBoxHeaderAppearance.text
+			.ColHeaderAppearance = ListBoxHeaderAppearance.headerText
 
 			.Columns = 38
-			.set_ColumnWidth(eRelColumns.payer, 167)
-			.TreeLineStyle = ListboxTreeLineStyle.none
+			.ColumnWidth(eRelColumns.payer) = 167
+			.TreeLineStyle = ListboxTreeLineStyle.treeNone
 
-			.set_ColumnWidth(eRelColumns.detailDescription, 0)
+			.ColumnWidth(eRelColumns.detailDescription) = 0
 
-			.set_ColumnWidth(eRelColumns.group_nbr, 153)
-			.set_ColumnWidth(eRelColumns.person_payer_id, 0)
-			.set_ColumnWidth(eRelColumns.client_nbr, 0)
-			.set_ColumnWidth(eRelColumns.person_id, 153)
-			.set_ColumnWidth(eRelColumns.start_date, 0)
-			.set_ColumnWidth(eRelColumns.end_date, 0)
+			.ColumnWidth(eRelColumns.group_nbr) = 153
+			.ColumnWidth(eRelColumns.person_payer_id) = 0
+			.ColumnWidth(eRelColumns.client_nbr) = 0
+			.ColumnWidth(eRelColumns.person_id) = 153
+			.ColumnWidth(eRelColumns.start_date) = 0
+			.ColumnWidth(eRelColumns.end_date) = 0
 
-			.set_ColumnWidth(eRelColumns.payr_line_cnt, 0)
-			.set_ColumnWidth(eRelColumns.address_line_cnt, 0)
-			.set_ColumnWidth(eRelColumns.patient_relationship, 0)
-			.set_ColumnWidth(eRelColumns.suborder, 0)
-			.set_ColumnWidth(eRelColumns.birth_date, 0)
-			.set_ColumnWidth(eRelColumns.social_security_nbr, 0)
-			.set_ColumnWidth(eRelColumns.last_name, 0)
-			.set_ColumnWidth(eRelColumns.first_name, 0)
-			.set_ColumnWidth(eRelColumns.middle_initial, 0)
-			.set_ColumnWidth(eRelColumns.insured_street_line1, 0)
-			.set_ColumnWidth(eRelColumns.insured_street_line2, 0)
-			.set_ColumnWidth(eRelColumns.insured_street_line3, 0)
-			.set_ColumnWidth(eRelColumns.insured_street_line4, 0)
-			.set_ColumnWidth(eRelColumns.BENEFIT_DESCR, 0)
-			.set_ColumnWidth(eRelColumns.insured_city, 0)
-			.set_ColumnWidth(eRelColumns.insured_state, 0)
-			.set_ColumnWidth(eRelColumns.insured_zipcode, 0)
-			.set_ColumnWidth(eRelColumns.insured_phone_nbr, 0)
-			.set_ColumnWidth(eRelColumns.person_insured_id, 0)
-			.set_ColumnWidth(eRelColumns.PAYER_AUTH, 153)
-			.set_ColumnWidth(eRelColumns.group_name, 0)
-			.set_ColumnWidth(eRelColumns.insured_sex, 0)
-			.set_ColumnWidth(eRelColumns.insured_employer, 0)
-			.set_ColumnWidth(eRelColumns.insured_employer_phone, 0)
-			.set_ColumnWidth(eRelColumns.PAYER_REFER, 0)
-			.set_ColumnWidth(eRelColumns.financial_cls, 0)
-			.set_ColumnWidth(eRelColumns.eVerify, 0)
-			.set_ColumnWidth(eRelColumns.payer_type, 0)
-			.set_ColumnWidth(eRelColumns.authoritative_party, 0)
+			.ColumnWidth(eRelColumns.payr_line_cnt) = 0
+			.ColumnWidth(eRelColumns.address_line_cnt) = 0
+			.ColumnWidth(eRelColumns.patient_relationship) = 0
+			.ColumnWidth(eRelColumns.suborder) = 0
+			.ColumnWidth(eRelColumns.birth_date) = 0
+			.ColumnWidth(eRelColumns.social_security_nbr) = 0
+			.ColumnWidth(eRelColumns.last_name) = 0
+			.ColumnWidth(eRelColumns.first_name) = 0
+			.ColumnWidth(eRelColumns.middle_initial) = 0
+			.ColumnWidth(eRelColumns.insured_street_line1) = 0
+			.ColumnWidth(eRelColumns.insured_street_line2) = 0
+			.ColumnWidth(eRelColumns.insured_street_line3) = 0
+			.ColumnWidth(eRelColumns.insured_street_line4) = 0
+			.ColumnWidth(eRelColumns.BENEFIT_DESCR) = 0
+			.ColumnWidth(eRelColumns.insured_city) = 0
+			.ColumnWidth(eRelColumns.insured_state) = 0
+			.ColumnWidth(eRelColumns.insured_zipcode) = 0
+			.ColumnWidth(eRelColumns.insured_phone_nbr) = 0
+			.ColumnWidth(eRelColumns.person_insured_id) = 0
+			.ColumnWidth(eRelColumns.PAYER_AUTH) = 153
+			.ColumnWidth(eRelColumns.group_name) = 0
+			.ColumnWidth(eRelColumns.insured_sex) = 0
+			.ColumnWidth(eRelColumns.insured_employer) = 0
+			.ColumnWidth(eRelColumns.insured_employer_phone) = 0
+			.ColumnWidth(eRelColumns.PAYER_REFER) = 0
+			.ColumnWidth(eRelColumns.financial_cls) = 0
+			.ColumnWidth(eRelColumns.eVerify) = 0
+			.ColumnWidth(eRelColumns.payer_type) = 0
+			.ColumnWidth(eRelColumns.authoritative_party) = 0
 
-			.set_ColumnWidth(eRelColumns.error_message, 0)
+			.ColumnWidth(eRelColumns.error_message) = 0
 
 			.CustomReorderColumns(Me.Name)
 
-			.set_ColumnText(eRelColumns.payer, "Payer")
-			.set_ColumnText(eRelColumns.group_nbr, "Policy Nbr")
-			.set_ColumnText(eRelColumns.person_id, "Card")
-			.set_ColumnText(eRelColumns.error_message, "Detail-2")
-			.set_ColumnText(eRelColumns.BENEFIT_DESCR, "Benefit Info")
+			.ColumnText(eRelColumns.payer) = "Payer"
+			.ColumnText(eRelColumns.group_nbr) = "Policy Nbr"
+			.ColumnText(eRelColumns.person_id) = "Card"
+			.ColumnText(eRelColumns.error_message) = "Detail-2"
+			.ColumnText(eRelColumns.BENEFIT_DESCR) = "Benefit Info"
 
-			.set_ColumnText(eRelColumns.PAYER_AUTH, "Auth")
-			.set_ColumnText(eRelColumns.PAYER_REFER, "Refer")
+			.ColumnText(eRelColumns.PAYER_AUTH) = "Auth"
+			.ColumnText(eRelColumns.PAYER_REFER) = "Refer"
 
 			' With the eligibility preference off, the Elig column is hidden and its header is
 			' left blank.
-			If CBool(gcODBC.GetPracticePref(eEligibility)) Then
-				.set_ColumnText(eRelColumns.eVerify, "Elig")
+			If CBool(gcODBC.GetPracticePref(PreferenceKeyID.mmEligRefInd)) Then
+				.ColumnText(eRelColumns.eVerify) = "Elig"
 			Else
-				.set_ColumnWidth(eRelColumns.eVerify, 0)
-				.set_ColumnText(eRelColumns.eVerify, vbNullString)
+				.ColumnWidth(eRelColumns.eVerify) = 0
+				.ColumnText(eRelColumns.eVerify) = vbNullString
 			End If
 
 			.MultiBand = True
@@ -418,7 +418,7 @@ BuildMenu_Error:
             .SetHeader()
 
             .RecalcHorizontalExtent()
-            .ScrollBars = ListBoxScrollBarConstants.Both '- 0
+            .ScrollBars = ListBoxScrollBarConstants.scrollBoth '- 0
 		End With
 
 		mclstPayers = lstPayers
@@ -426,19 +426,19 @@ BuildMenu_Error:
 			.MMMisc = gcMisc
 			.MMODBC = gcODBC
 			.Columns = 10
-			.set_ColumnWidth(ePayerColumns.transType, 0)
-			.set_ColumnWidth(ePayerColumns.transId, 0)
-			.set_ColumnWidth(ePayerColumns.transNew, 0)
-			.set_ColumnWidth(ePayerColumns.transSave, 0)
-			.set_ColumnWidth(ePayerColumns.tableRef, 0)
-			.set_ColumnWidth(ePayerColumns.DR, 0)
-        .set_ColumnWidth(ePayerColumns.PayerName, 100)
-        .set_ColumnWidth(ePayerColumns.InsuredName, 100)
-        .set_ColumnWidth(ePayerColumns.patRelationship, 7)
-        .set_ColumnText(ePayerColumns.PayerName, "Payer Name")
-        .set_ColumnText(ePayerColumns.InsuredName, "Insured Name")
-        .set_ColumnText(ePayerColumns.patRelationship, "Relationship")
-        .set_ColumnWidth(ePayerColumns.PrimaryKey, 0)
+			.ColumnWidth(ePayerColumns.transType) = 0
+			.ColumnWidth(ePayerColumns.transId) = 0
+			.ColumnWidth(ePayerColumns.transNew) = 0
+			.ColumnWidth(ePayerColumns.transSave) = 0
+			.ColumnWidth(ePayerColumns.tableRef) = 0
+			.ColumnWidth(ePayerColumns.DR) = 0
+        .ColumnWidth(ePayerColumns.PayerName) = 100
+        .ColumnWidth(ePayerColumns.InsuredName) = 100
+        .ColumnWidth(ePayerColumns.patRelationship) = 7
+        .ColumnText(ePayerColumns.PayerName) = "Payer Name"
+        .ColumnText(ePayerColumns.InsuredName) = "Insured Name"
+        .ColumnText(ePayerColumns.patRelationship) = "Relationship"
+        .ColumnWidth(ePayerColumns.PrimaryKey) = 0
         .SetHeader()
 			.RecalcHorizontalExtent()
 			.AutoRespond = False
@@ -450,26 +450,26 @@ BuildMenu_Error:
 			.MMMisc = gcMisc
 			.MMODBC = gcODBC
 			.Columns = 6
-			.set_ColumnWidth(SigEvCols.tranType, 0)
-			.set_ColumnWidth(SigEvCols.createdate, 100)
-			.set_ColumnWidth(SigEvCols.description, 120)
-			.set_ColumnWidth(SigEvCols.user, 200)
-			.set_ColumnWidth(SigEvCols.prevalue, 0)
-			.set_ColumnWidth(SigEvCols.postValue, 0)
+			.ColumnWidth(SigEvCols.tranType) = 0
+			.ColumnWidth(SigEvCols.createdate) = 100
+			.ColumnWidth(SigEvCols.description) = 120
+			.ColumnWidth(SigEvCols.user) = 200
+			.ColumnWidth(SigEvCols.prevalue) = 0
+			.ColumnWidth(SigEvCols.postValue) = 0
 
-			.set_ColumnText(SigEvCols.createdate, "Date/Time")
+			.ColumnText(SigEvCols.createdate) = "Date/Time"
 			' The description column is titled Creator and the user column holds the event text;
 			' GetSigEvents fills the two crosswise to match these headers.
-			.set_ColumnText(SigEvCols.description, "Creator")
-			.set_ColumnText(SigEvCols.user, "Significant Event Description")
-			.set_ColumnText(SigEvCols.prevalue, "Pre Mod")
-			.set_ColumnText(SigEvCols.postValue, "Post Mod")
+			.ColumnText(SigEvCols.description) = "Creator"
+			.ColumnText(SigEvCols.user) = "Significant Event Description"
+			.ColumnText(SigEvCols.prevalue) = "Pre Mod"
+			.ColumnText(SigEvCols.postValue) = "Post Mod"
 
-			.set_ColumnTextStyle(SigEvCols.createdate, HeaderStyles.LEFT_HEADER)
-			.set_ColumnTextStyle(SigEvCols.description, HeaderStyles.LEFT_HEADER)
-			.set_ColumnTextStyle(SigEvCols.user, HeaderStyles.LEFT_HEADER)
-			.set_ColumnTextStyle(SigEvCols.prevalue, HeaderStyles.LEFT_HEADER)
-			.set_ColumnTextStyle(SigEvCols.postValue, HeaderStyles.LEFT_HEADER)
+			.ColumnTextStyle(SigEvCols.createdate) = HeaderStyles.Left
+			.ColumnTextStyle(SigEvCols.description) = HeaderStyles.Left
+			.ColumnTextStyle(SigEvCols.user) = HeaderStyles.Left
+			.ColumnTextStyle(SigEvCols.prevalue) = HeaderStyles.Left
+			.ColumnTextStyle(SigEvCols.postValue) = HeaderStyles.Left
 
 			.SetHeader()
 			.RecalcHorizontalExtent()
@@ -558,10 +558,10 @@ MMUpdateEncounterCopay_Error:
 
             ' The format and the name lookup are keyed by SigEvCols values, which have to line up
             ' with the selected columns: createdate with create_timestamp, user with created_by.
-            .FormatCol(SigEvCols.createdate) = TransTypeFormat.tdDateTimeFormat '- 42
+            .FormatCol(SigEvCols.createdate) = TransTypeFormat.mmFormatDateTimeDateTime '- 42
 
             .CodeListFile(SigEvCols.user) = "mf_user_mstr,first_name,mi,last_name,user_id"
-            .CodeListFileFormat(SigEvCols.user) = TransTypeFormat.tBlendFormat '- 16
+            .CodeListFileFormat(SigEvCols.user) = TransTypeFormat.mmFormatFullName '- 16
 
         End With
 

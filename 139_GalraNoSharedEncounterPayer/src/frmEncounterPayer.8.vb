@@ -146,9 +146,9 @@ VerifyEncounterPersonErr:
 
     Private Sub lstRelations_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstRelations.ItemDblClick
         Select Case AreaType
-            Case GalraNo.Epm.Components.ListBox.ngColHeaderArea
-            Case GalraNo.Epm.Components.ListBox.ngSortButtonArea
-            Case GalraNo.Epm.Components.ListBox.ngDataArea
+            Case GalraNo.Epm.Components.ListBox.ListBoxAreaType.constColumn
+            Case GalraNo.Epm.Components.ListBox.ListBoxAreaType.constButton
+            Case GalraNo.Epm.Components.ListBox.ListBoxAreaType.constText
                 ' ListIndex -1 means no row is selected.
                 If mclstRelations.ListIndex <> -1 Then
                     'If in history mode then disable the controls and don't do anything
@@ -207,7 +207,7 @@ GetLocationIdErr:
         'make form readonly if not Authorized
 
         'If screen is in ReadOnly mode leave it so and don't check for security
-        If myMode <> mmModeRead AndAlso gcSecurity IsNot Nothing Then
+        If myMode <> mmModeLab AndAlso gcSecurity IsNot Nothing Then
 
             GetLocationId()
             ' An empty location id skips the permission check, so the form stays editable when the
@@ -351,9 +351,9 @@ GetLocationIdErr:
     Private Sub lstRelations_ItemClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstRelations.ItemClick
 
         Select Case AreaType
-            Case GalraNo.Epm.Components.ListBox.ngColHeaderArea
-            Case GalraNo.Epm.Components.ListBox.ngSortButtonArea
-            Case GalraNo.Epm.Components.ListBox.ngDataArea
+            Case GalraNo.Epm.Components.ListBox.ListBoxAreaType.constColumn
+            Case GalraNo.Epm.Components.ListBox.ListBoxAreaType.constButton
+            Case GalraNo.Epm.Components.ListBox.ListBoxAreaType.constText
                 ' Only Button 1 opens insurance maintenance. Other buttons pass through with no
                 ' effect.
                 If Button = 1 Then
@@ -371,7 +371,7 @@ GetLocationIdErr:
                             objInsurance.PersonID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 4)
                             objInsurance.PayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 3)
                             objInsurance.PersonPayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 7)
-                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngModeEdit
+                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                             objInsurance.EncounterInd = True
                             objInsurance.EncounterID = msEncounterID
                             objInsurance.EncounterCopayAmt = MMGetCachedEncounterCopay(objInsurance.PersonPayerID)
@@ -406,7 +406,7 @@ GetLocationIdErr:
                             objInsurance.PersonID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 4)
                             objInsurance.PayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 3)
                             objInsurance.PersonPayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 7)
-                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngModeEdit
+                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                             objInsurance.EncounterInd = True
                             objInsurance.EncounterID = msEncounterID
                             objInsurance.EncounterCopayAmt = MMGetCachedEncounterCopay(objInsurance.PersonPayerID)
@@ -433,7 +433,7 @@ GetLocationIdErr:
                             objInsurance.PersonID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 4)
                             objInsurance.PayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 3)
                             objInsurance.PersonPayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 7)
-                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngModeEdit
+                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                             objInsurance.EncounterInd = True
                             objInsurance.EncounterID = msEncounterID
                             objInsurance.EncounterCopayAmt = MMGetCachedEncounterCopay(objInsurance.PersonPayerID)
@@ -460,7 +460,7 @@ GetLocationIdErr:
                             objInsurance.PersonID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 4)
                             objInsurance.PayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 3)
                             objInsurance.PersonPayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 7)
-                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngModeEdit
+                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                             objInsurance.EncounterInd = True
                             objInsurance.EncounterID = msEncounterID
                             objInsurance.EncounterCopayAmt = MMGetCachedEncounterCopay(objInsurance.PersonPayerID)
@@ -489,7 +489,7 @@ GetLocationIdErr:
                             objInsurance.PersonID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 4)
                             objInsurance.PayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 3)
                             objInsurance.PersonPayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 7)
-                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngModeEdit
+                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                             objInsurance.EncounterInd = True
                             objInsurance.EncounterID = msEncounterID
                             objInsurance.EncounterCopayAmt = MMGetCachedEncounterCopay(objInsurance.PersonPayerID)
@@ -518,7 +518,7 @@ GetLocationIdErr:
                             objInsurance.PersonID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 4)
                             objInsurance.PayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 3)
                             objInsurance.PersonPayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 7)
-                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngModeEdit
+                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                             objInsurance.EncounterInd = True
                             objInsurance.EncounterID = msEncounterID
                             objInsurance.EncounterCopayAmt = MMGetCachedEncounterCopay(objInsurance.PersonPayerID)
@@ -546,7 +546,7 @@ GetLocationIdErr:
                             objInsurance.PersonID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 4)
                             objInsurance.PayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 3)
                             objInsurance.PersonPayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 7)
-                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngModeEdit
+                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                             objInsurance.EncounterInd = True
                             objInsurance.EncounterID = msEncounterID
                             objInsurance.EncounterCopayAmt = MMGetCachedEncounterCopay(objInsurance.PersonPayerID)
@@ -579,7 +579,7 @@ GetLocationIdErr:
                             objInsurance.PersonID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 4)
                             objInsurance.PayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 3)
                             objInsurance.PersonPayerID = gcMisc.StringParse(mclstRelations.ItemDataString(Index), vbLf, 7)
-                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngModeEdit
+                            objInsurance.Mode = GalraNo.[Shared].Insurance.ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                             objInsurance.EncounterInd = True
                             objInsurance.EncounterID = msEncounterID
                             objInsurance.EncounterCopayAmt = MMGetCachedEncounterCopay(objInsurance.PersonPayerID)

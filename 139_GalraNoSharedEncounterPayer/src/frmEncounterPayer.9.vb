@@ -4,7 +4,6 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Friend Class frmEncounterPayer
     Inherits System.Windows.Forms.Form
 
-    Public Property Status As String
 
     Private Sub lstRelations_MouseEnter(ByRef column As Integer, ByRef row As Integer, ByRef x As Single, ByRef y As Single, ByRef width As Single, ByRef height As Single, ByRef parentRow As Single) Handles lstRelations.MouseEnter
 
@@ -35,7 +34,7 @@ Partial Friend Class frmEncounterPayer
                                 lblTip(0).Text = "Effective " & sEffective
                                 ' Only the expiry date passes through DBFormat. The effective date
                                 ' is shown as the grid holds it.
-                                lblTip(1).Text = "Expires " & gcODBC.DBFormat(sExpires, TransTypeFormat.EPMDate)
+                                lblTip(1).Text = "Expires " & gcODBC.DBFormat(sExpires, TransTypeFormat.mmFormatDate)
                                 ' SetBounds applies only the bounds named in the flags. Height is
                                 ' not among them, so the height argument is ignored and the panel
                                 ' keeps its current height. The tip sits 50 to the right of and 40
@@ -168,7 +167,7 @@ Partial Friend Class frmEncounterPayer
                                     " and person_payer_id = '" & gcODBC.DBCheckSingleQuotes(sPayerID) & "'" & _
                                     " and referral_ind = 'N'"
                                 .Columns = "encounters"
-                                .FormatCol(1) = TransTypeFormat.EPMDecimal
+                                .FormatCol(1) = TransTypeFormat.mmFormatFloat
 
                             End With
                             iRet = gcODBC.DBLoadArray(oPayer, arData, iColumnCount, iRowCount, Nothing)
@@ -287,7 +286,7 @@ Partial Friend Class frmEncounterPayer
                                     " and person_payer_id = '" & gcODBC.DBCheckSingleQuotes(sPayerID) & "'" & _
                                     " and referral_ind = 'Y'"
                                 .Columns = "encounters"
-                                .FormatCol(1) = TransTypeFormat.EPMDecimal
+                                .FormatCol(1) = TransTypeFormat.mmFormatFloat
 
                             End With
                             iRet = gcODBC.DBLoadArray(oPayer, arData, iColumnCount, iRowCount, Nothing)

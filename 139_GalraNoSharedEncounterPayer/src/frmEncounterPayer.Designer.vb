@@ -32,7 +32,7 @@ Partial Class frmEncounterPayer
     Public WithEvents imgIns As System.Windows.Forms.PictureBox
     Public WithEvents lblPatientName As System.Windows.Forms.Label
     Friend WithEvents cboInsVerified As System.Windows.Forms.ComboBox
-    Friend WithEvents ctlHelpLab As GalraNo.Epm.Components.UI.NGEPMHelp
+    Friend WithEvents ctlHelpLab As GalraNo.Epm.Components.UI.TALBETRAHelp
 
     Private msPatName As String = String.Empty
     Private msCOB1PersonID As String = String.Empty

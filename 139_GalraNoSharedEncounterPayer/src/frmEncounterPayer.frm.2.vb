@@ -14,50 +14,6 @@ Imports GalraNo.Epm.Components.BusinessModel.Claims
 Partial Friend Class frmEncounterPayer
 	Inherits System.Windows.Forms.Form
 
-	'Member Property Variables Set via pProperty Property Procedures
-	Private msCOB1PersonID As String
-	Private msCOB1PayerID As String
-	Private msCOB1PersonPayerID As String
-
-	Private mtTrans As MITAREXTransType
-	Private masEncData(,) As String
-	Private masPayerData(,) As String
-	Private msEncounterID As String
-	Private msPersonID As String
-	Private mbDirty As Boolean
-	Private myMode As Byte 'Mode flag used by the ListBox code.
-	Private msStatus As String
-	Private mbPreList As Boolean
-	Private mbAutoFlow As Boolean
-	Private mbCaseMode As Boolean
-	Private msInsWithTrans As String
-	Private mbGotCharge As Boolean
-	Private mclsEncounterPayers As MITAREXEncounterPayers
-	Private mclstPayers As GalraNo.Epm.Components.ListBox.MITAREXListBox
-	Private mbCalledFromCase As Boolean
-	Private mbPreventAddRemove As Boolean
-
-	Private msPrimPersonPayerId As String
-	Private msPrimPayerId As String
-	Private msSecPersonPayerId As String
-	Private msSecPayerId As String
-	Private msTerPersonPayerId As String
-	Private msTerPayerId As String
-	Private msPrevPrimPersonPayerId As String
-	Private msPrevPrimPayerId As String
-	Private mbPrimaryPayerModified As Boolean
-
-	Private msPrimInsPersonPayerId As String
-	Private msSecInsPersonPayerId As String
-	Private msTerInsPersonPayerId As String
-	Private msEncPriCopayAmt As String
-	Private msEncSecCopayAmt As String
-	Private msEncTerCopayAmt As String
-
-	Private msRemoveInsurance As Boolean
-
-	Public WithEvents cmdCancel As System.Windows.Forms.Button
-	Public WithEvents lblPatName As System.Windows.Forms.Label
 
 	Private Sub cmdOk_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles cmdOk.Click
 		Dim oSigEvents As New SignificantEvents.MITAREXSigEvents(gcMisc, gcODBC)
@@ -177,7 +133,7 @@ Partial Friend Class frmEncounterPayer
 						If Not mbCaseMode Then
 
 							With oManagedCare
-								.ContractEditModule = CMN.ContractEditModuleConstants.EncounterPayer
+								.ContractEditModule = MITAREXBizModel.ContractEditModuleConstants.EncounterPayer
 								'tack on the quotes no matter what, because you cannot test for null and empty by testing for empty.
 								If CheckforCharge(msEncounterID) Then
 
@@ -209,7 +165,7 @@ Partial Friend Class frmEncounterPayer
 						If Not mbCaseMode Then
 
 							With oManagedCare
-								.ContractEditModule = CMN.ContractEditModuleConstants.EncounterPayer
+								.ContractEditModule = MITAREXBizModel.ContractEditModuleConstants.EncounterPayer
 								'tack on the quotes no matter what, because you cannot test for null and empty by testing for empty.
 								If CheckforCharge(msEncounterID) Then
 
@@ -236,7 +192,7 @@ Partial Friend Class frmEncounterPayer
 		End If
 
 		'Add support for SelfPay
-        If myMode <> mmModeLab And mbCalledFromCase = False And geSource = gsCHARGEENTRY And msCOB1PayerID = vbNullString Then  'SelfPay
+        If myMode <> mmModeLab And mbCalledFromCase = False And geSource = Misc.SourceApplication.Charges And msCOB1PayerID = vbNullString Then  'SelfPay
             sSelfEncounters = vbNullString
             If mclstPayers.ListCount > 0 _
                 AndAlso FindSelfPayEncounters(sSelfEncounters) Then
@@ -266,7 +222,7 @@ Partial Friend Class frmEncounterPayer
 
 
 		'Se the dirty flag to false to enable the cancel button to work.
-		gcPlaybook.MMPostMessage(QBCalls.QB_MM_REFRESH_INSURANCE, Me, msPersonID, msEncounterID)
+		gcPlaybook.MMPostMessage(Playbook.QBCalls.mmWREncounterInsChange, Me, msPersonID, msEncounterID)
 		mbDirty = False
 
 		Me.Close()
@@ -309,7 +265,7 @@ exit_Handler:
 			If lRet = -1 Then  'successful update
                 With clsManagedCare
                     .SuppressAlerts = True
-                    .ContractEditModule = CMN.ContractEditModuleConstants.EncounterPayer
+                    .ContractEditModule = MITAREXBizModel.ContractEditModuleConstants.EncounterPayer
                     .ProrateEncounter(msEncounterID, True, vbNullString, False, vbNullString, False)
                 End With
 
@@ -339,12 +295,12 @@ exit_Handler:
 		' With both dates blank no date clause is added. Each bound is compared at 00:00:00, so an
 		' encounter billed later on the expiry date falls outside.
 		If Len(sEffDate) > 0 And Len(sExpDate) = 0 Then
-            sRet = sRet & "and billable_timestamp >= " & gcODBC.GetDBConvert("'" & gcODBC.DBFormat(sEffDate, gcODBC.DATE_TIME_FOR_SQL, True) & " 00:00:00'", "timestamp", "YYYYMMDD HH24:MI:SS") & " "
+            sRet = sRet & "and billable_timestamp >= " & gcODBC.GetDBConvert("'" & gcODBC.DBFormat(sEffDate, TransTypeFormat.DATE_TIME_FOR_SQL, True) & " 00:00:00'", "timestamp", "YYYYMMDD HH24:MI:SS") & " "
 		ElseIf Len(sEffDate) = 0 And Len(sExpDate) > 0 Then
-            sRet = sRet & "and billable_timestamp <= " & gcODBC.GetDBConvert("'" & gcODBC.DBFormat(sExpDate, gcODBC.DATE_TIME_FOR_SQL, True) & " 00:00:00'", "timestamp", "YYYYMMDD HH24:MI:SS") & " "
+            sRet = sRet & "and billable_timestamp <= " & gcODBC.GetDBConvert("'" & gcODBC.DBFormat(sExpDate, TransTypeFormat.DATE_TIME_FOR_SQL, True) & " 00:00:00'", "timestamp", "YYYYMMDD HH24:MI:SS") & " "
 		ElseIf Len(sEffDate) > 0 And Len(sExpDate) > 0 Then
-            sRet = sRet & "and billable_timestamp >= " & gcODBC.GetDBConvert("'" & gcODBC.DBFormat(sEffDate, gcODBC.DATE_TIME_FOR_SQL, True) & " 00:00:00'", "timestamp", "YYYYMMDD HH24:MI:SS") _
-                        & " and billable_timestamp <= " & gcODBC.GetDBConvert("'" & gcODBC.DBFormat(sExpDate, gcODBC.DATE_TIME_FOR_SQL, True) & " 00:00:00'", "timestamp", "YYYYMMDD HH24:MI:SS") & " "
+            sRet = sRet & "and billable_timestamp >= " & gcODBC.GetDBConvert("'" & gcODBC.DBFormat(sEffDate, TransTypeFormat.DATE_TIME_FOR_SQL, True) & " 00:00:00'", "timestamp", "YYYYMMDD HH24:MI:SS") _
+                        & " and billable_timestamp <= " & gcODBC.GetDBConvert("'" & gcODBC.DBFormat(sExpDate, TransTypeFormat.DATE_TIME_FOR_SQL, True) & " 00:00:00'", "timestamp", "YYYYMMDD HH24:MI:SS") & " "
 		End If
 
 		GetSelfPayEncountersSQLWhere = sRet
@@ -355,7 +311,7 @@ exit_Handler:
 
 		bRet = False
 
-		sBillableTS = gcODBC.DBFormat(sBillableTS, DATE_TIME_FOR_SQL, False)
+		sBillableTS = gcODBC.DBFormat(sBillableTS, TransTypeFormat.DATE_TIME_FOR_SQL, False)
 
 		If Len(sEffDate) > 0 And Len(sExpDate) = 0 Then
 			' These are string comparisons. They follow date order only while both sides use the
@@ -426,12 +382,12 @@ exit_Handler:
 							"and pe.enc_status not in ('A','H') and pe.enc_id <> '" & Replace(msEncounterID, "'", "''") & "' "
 				' Encounters tied to a case are excluded unless the practice bills unassociated
 				' encounters.
-				If Not gcODBC.GetPracticePref(gppBILL_UNASSOCIATED, False) Then
+				If Not gcODBC.GetPracticePref(Epm.Components.App.PreferenceKeyID.gppBILL_UNASSOCIATED, False) Then
 					.Where = .Where & "and pe.casemgt_case_id is null"
 				End If
 				' With Encounter Changes permission, encounters that already have charges are
 				' excluded.
-				If gcSecurity.CheckOperation(PERM_ENCOUNTER_CHANGES) Then
+				If gcSecurity.CheckOperation(Security.PermPosOperation.PERM_ENCOUNTER_CHANGES) Then
 					'This one isn't being done with a join because it takes too long to process
 					.Where = .Where & " and not exists (select 1 from charges where pe.enc_id = charges.source_id and charges.source_type = 'V') "
 				End If
@@ -536,7 +492,7 @@ exit_Handler:
 		' here only while the encounter is in progress or from case management, and never while an
 		' approval is pending. Without that permission, only a pending approval blocks removal of
 		' the primary.
-		If gcSecurity.CheckOperation(PERM_ENCOUNTER_CHANGES) Then
+		If gcSecurity.CheckOperation(Security.PermPosOperation.PERM_ENCOUNTER_CHANGES) Then
 			If Not CalledFromEncounterChanges AndAlso mbGotCharge AndAlso mclstPayers.ListIndex = 0 Then
 				If ApprovalPending("A") Then
 					result = gcMisc.ShowMessageBox("This encounter is pending an approval.  The primary insurance cannot be changed.", MsgBoxStyle.Exclamation, "")
@@ -628,7 +584,7 @@ exit_Handler:
 			'Remove the assocoiation from the person to the payer in the person_payer
 			'table.
 			With mclsEncounterPayers
-				.ContractEditModule = CMN.ContractEditModuleConstants.EncounterPayer
+				.ContractEditModule = MITAREXBizModel.ContractEditModuleConstants.EncounterPayer
 				.CalledFromEncounterChanges = CalledFromEncounterChanges
 				' The row leaves the list only if the database removal succeeds.
 				If .RemoveEncounterPayer(msEncounterID, sPayerID, sPersonID, Nothing, Nothing, Nothing, sPersonPayerID) Then

@@ -111,7 +111,7 @@ ProcError:
 
 	Private Sub cmdArrow_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdArrow.ClickEvent
 		
-		gcPlaybook.MMPostMessage(QBCalls.MMPB_BUTTON_CLICKED, Me, cmdArrow)
+		gcPlaybook.MMPostMessage(QBCalls.WhichButtonPressed, Me, cmdArrow)
 		
 		' miNextFlow is set through MMPB_NEXTFLOW. Until a positive value arrives, the arrow only
 		' posts the playbook message and does not commit.
@@ -123,7 +123,7 @@ ProcError:
 	
 	Public Sub MMProcessMessage(ByRef eMsgID As QBCalls, ByRef objCaller As Object, ParamArray avparms() As Object)
 		Select Case eMsgID
-			Case QBCalls.MMPB_NEXTFLOW
+			Case QBCalls.SetNextFlow
 				' Only the first parameter is read, and it must be convertible to Short.
 				If Not IsNothing(avparms(0)) Then
 					miNextFlow = CShort(avparms(0))
@@ -323,7 +323,7 @@ ProcError:
 			If Len(MedHold) > 0 Then
 				With clsAlert
 					.Add(Str(iLeft))
-					.Item(iLeft).BulletType = BulletTypeEnum.giGRAPHIC
+					.Item(iLeft).BulletType = BulletTypeEnum.ImageBullet
 					.Item(iLeft).TitleForeColor = Color.Red
 					.Item(iLeft).TitleText = MedHold
 					.Item(iLeft).BulletImageName = "listalert"
@@ -335,7 +335,7 @@ ProcError:
 			If Len(FaceAmountHolder) > 0 Then
 				With clsAlert
 					.Add(Str(iLeft))
-					.Item(iLeft).BulletType = BulletTypeEnum.giGRAPHIC
+					.Item(iLeft).BulletType = BulletTypeEnum.ImageBullet
 					.Item(iLeft).TitleForeColor = Color.Red
 					.Item(iLeft).TitleText = FaceAmountHolder
 					.Item(iLeft).BulletImageName = "listalert"
@@ -348,7 +348,7 @@ ProcError:
 			Dim EnableSave As Boolean
 			Dim EnablePayer As Boolean
 			
-			gcBizModel.ProcessContractEdit(MITAREXBizModel.ContractEditIDConstants.gConInvalidRndrPhy, MITAREXBizModel.ContractEditModuleConstants.peOther, EnableEdit, EnableSave, EnablePayer)
+			gcBizModel.ProcessContractEdit(MITAREXBizModel.ContractEditIDConstants.mmContractEditIDNonParProv, MITAREXBizModel.ContractEditModuleConstants.peOther, EnableEdit, EnableSave, EnablePayer)
 			If EnablePayer Then
 				
 				sRendering = GetRendering()
@@ -391,7 +391,7 @@ ProcError:
 				If Len(ContractEdit) > 0 Then
 					With clsAlert
 						.Add(Str(iLeft))
-						.Item(iLeft).BulletType = BulletTypeEnum.giGRAPHIC
+						.Item(iLeft).BulletType = BulletTypeEnum.ImageBullet
 						.Item(iLeft).TitleForeColor = Color.Red
 						' sContractParticipating is only set when an entry was added to
 						' ContractEdit, so it always holds the title here.

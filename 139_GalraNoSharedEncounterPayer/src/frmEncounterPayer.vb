@@ -426,7 +426,7 @@ ExitMMClipTextLabel:
                             .PersonID = sPersonID
                             .PayerID = sPayerID
                             .PersonPayerID = vbNullString
-                            .Mode = ZENREROInsurance.InsuranceMaintenanceMode.mmAdd
+                            .Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceNew
                             .EmpID = gcMisc.StringParse(mclstRelations.ItemDataString(mclstRelations.ListIndex, Nothing), vbLf, 6, 0)
                             .EmpName = gcMisc.StringParse(mclstRelations.ItemDataString(mclstRelations.ListIndex, Nothing), vbLf, 8, 0)
                             .EncounterCopayAmt = vbNullString
@@ -459,7 +459,7 @@ ExitMMClipTextLabel:
                             .EmpName = gcMisc.StringParse(mclstRelations.ItemDataString(mclstRelations.ListIndex, Nothing), vbLf, 8, 0)
                             .EncounterInd = True
                             .EncounterID = msEncounterID
-                            .Mode = ZENREROInsurance.InsuranceMaintenanceMode.mmModify
+                            .Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify
                             .Go()
                             If .Status = 3011 Then
                                 MMUpdateEncounterCopay(gcMisc.StringParse(mclstRelations.ItemDataString(mclstRelations.ListIndex, Nothing), vbLf, 7, 0), .EncounterCopayAmt, .EncounterCopayExempt)
@@ -525,7 +525,7 @@ ExitMMClipTextLabel:
 
                 ' Also reached when DupCheck returns False or the expiry prompt is declined. Only
                 ' the early Exit Sub paths skip these alerts.
-                If (mbCalledFromCheckIn And gcODBC.GetPracticePref(PreferenceKeyID.ShowPayerAlertAtCheckIn, False)) Or (mbCalledFromCheckOut And gcODBC.GetPracticePref(PreferenceKeyID.ShowPayerAlertAtCheckOut, False)) Then
+                If (mbCalledFromCheckIn And gcODBC.GetPracticePref(PreferenceKeyID.mmAlertsPayerCheckin, False)) Or (mbCalledFromCheckOut And gcODBC.GetPracticePref(PreferenceKeyID.mmAlertsPayerCheckout, False)) Then
                     ShowPayerMasterAlert(sPayerID)
                 End If
                 If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PricingRegionLocationAlert, False) Then

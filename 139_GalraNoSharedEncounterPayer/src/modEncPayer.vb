@@ -19,7 +19,7 @@ Friend Module modEncPayer
 
     Public gcODBC As NGEPMCDB
     Public gcMisc As MITAREXMisc
-    Public gcPlaybook As MITAREXPlayBook
+    Public gcPlaybook As Epm.Components.Playbook.MITAREXPlayBook
     Public gcPersonLookup As GalraNo.[Shared].PersonLookup.ZENREROPersonLookup
     Public gcInsurance As GalraNo.[Shared].Insurance.ZENREROInsurance
     Public gcEventsSettings As MITAREXEventSettings
@@ -32,6 +32,32 @@ Friend Module modEncPayer
     Public geSource As SourceApplication
 
     Public gcSecurity As MITAREXSecurity
+
+    ' Another version's constants this part's forms use; no built part declares them.
+    ' The arrow's next flow when none is set: MMProcessMessage stores a positive flow and the arrow
+    ' acts only on one above 0.
+    Friend Enum EPMWindowConstants
+        lEPMNoWindow = 0
+    End Enum
+
+    ' MITAREXListBox.Drag starts a drag on action 1.
+    Friend Enum EPMDragDropDragConstants
+        lEPMDragDropDrag = 1
+    End Enum
+
+    ' Normal is no style bit. NoColumnSort has no bit in ColumnStylesEx and the ColumnStyle setter
+    ' does not act on this one; the header menu puts Normal back right after.
+    Friend Enum EPMEnhancedListColumnStyleConstants
+        lEPMEnhancedListColumnStyleNormal = 0
+        lEPMEnhancedListColumnStyleNoColumnSort = &H40000
+    End Enum
+
+    ' The form's status: cancel is the 3006 cmdCancel sets; stay active (a close with no reason)
+    ' has no number of its own elsewhere.
+    Friend Enum NGStatus
+        ngCancelMe = 3006
+        ngStayActive = 13901
+    End Enum
 
     ''' <summary>
     ''' Picks the trailing column set for one UNION branch. Every set must produce the same number
@@ -898,7 +924,7 @@ PreExitNow:
 
             ' Optical uses optical_ind to pick encounters. Billing and every other source use
             ' billable_ind.
-            If geSource = SourceApplication.Billing Then
+            If geSource = SourceApplication.ngSourceEPM Then
                 If sEncounterDate = vbNullString Then
                     .Where = "where practice_id = '" & gcMisc.PracticeID & _
                     "' and person_id = '" & SqlEscape(sPersonID) & _
@@ -910,7 +936,7 @@ PreExitNow:
                     gcODBC.GetDBConvert(sDate, "datetime", _
                     "MM/DD/YYYY HH:MI:SS AM") & " and billable_ind = 'Y'"
                 End If
-            ElseIf geSource = SourceApplication.Optical Then
+            ElseIf geSource = SourceApplication.ngSourceOptik Then
                 If sEncounterDate = vbNullString Then
                     .Where = "where practice_id = '" & gcMisc.PracticeID & _
                     "' and person_id = '" & SqlEscape(sPersonID) & "' and optical_ind = 'Y'"

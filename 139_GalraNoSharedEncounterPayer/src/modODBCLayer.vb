@@ -79,7 +79,7 @@ Module modODBCLayer
 Exit Function
 
 ErrorHandler:
-		' Any runtime error disconnects and releases the shared objects, and the function returns
+		' Any runtime error disconnects and releases the database object, and the function returns
 		' False.
 		ExitApp()
 
@@ -94,9 +94,8 @@ ErrorHandler:
 		'Disconnecting the database connection
 		nRet = gcODBC.DBDisconnect()
 
-		'Releases the private data(nothing meaning deallocating the memory)
+		'Releases the database object. Misc stays: VerifyObjects shows its connection message through it.
 		gcODBC = Nothing
-		gcMisc = Nothing
 
 	End Sub
 

@@ -309,6 +309,8 @@ Public Enum QBCalls
     SetNextFlow = 9423
     SetPatientId = 9424
     WhichButtonPressed = 9425
+    ' Posted by the encounter payer (139) after a person was changed from its relations list.
+    Unload = 13901
 End Enum
 
 ''' <summary>

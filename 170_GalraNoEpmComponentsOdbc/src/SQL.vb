@@ -532,6 +532,10 @@ Public Enum TransTypeFormat
     tpLiteralNull = 9442
     transstr = 9443
     TypeNAME = 9444
+    ' Date formats the encounter payer (139) gives billable dates for its self-pay encounter
+    ' query and comparison; DBFormat's default case handles them.
+    DATE_TIME_FOR_SQL = 13901
+    DATE_SCHEDULE_FOR_SQL = 13902
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -614,6 +618,8 @@ Public Enum SignatureFormat
     ngTTSignature = -9405
     ngWithFormats = -9406
     NoSigning = mmSigNone
+    ' The signature the encounter payer's note insert (139) asks for; no format above stands for it.
+    PAD = -13901
 End Enum
 
 ''' <summary>

@@ -374,6 +374,16 @@ Public Enum PermPosOperation
     ViewOnlineFormMessages = 9419
     ViewPatientOnlineFormAnalysis = 9420
     ViewPatientOnlineFormMessages = 9421
+    ' Rights the encounter payer (139) checks; no operation above stands for them, so they stay refused
+    ' until granted. InTxEnc is that version's name for the Encounter Changes right.
+    PERM_ENCOUNTER_CHANGES = 13901
+    InTxEnc = PERM_ENCOUNTER_CHANGES
+    OP_ENCOUNTER_PAYER_ADD = 13902
+    OP_CHGTRAN_ADD = 13903
+    OP_CHGTRAN_POST = 13904
+    OP_CHGTRAN_UPD = 13905
+    OP_CHGTRAN_DEL = 13906
+    PsclProgramList_txtICD9 = 13907
 End Enum
 
 ''' <summary>

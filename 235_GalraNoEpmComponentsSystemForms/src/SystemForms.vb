@@ -19,6 +19,8 @@ Public Enum SystemFormsNoteMode
     ngSysFormNewICSPageNote = 13
     ngSysFormOpenICSDocNote = 14
     ngSysFormOpenICSPageNote = 15
+    ' The note mode the encounter payer (139) opens significant-event notes in.
+    FlexForm = 13901
 End Enum
 
 ''' <summary>

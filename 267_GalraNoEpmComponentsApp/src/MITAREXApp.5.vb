@@ -935,6 +935,10 @@ Public Enum EnterprisePreferenceKeyID
 	USEMANDRACELANGRELIGUNEM = 94149
 	USEMANDREL = 94150
 	USEMANDRELATION = 94151
+	' Enterprise preferences the encounter payer (139) reads; no key above stands for them.
+	SpecialtySpecificCopays = 13901
+	APP_USE_GRID_INSURANCE_TYPE = 13902
+	PricingRegionLocationAlert = 13903
 End Enum
 
 ''' <summary>

@@ -1652,4 +1652,13 @@ Public Enum PreferenceKeyID As Integer
     UseBillingLinkAsBillingPref = 94174
     ViewByInappropriateProvisibPref = 94175
     WORK_CONTACT_NUM = 94176
+    ' Practice preferences the encounter payer (139) reads; no key above stands for them.
+    ARProcessPref_AlwaysDefaultToProviderPlanId = 13901
+    ARProcessPref_CaseRulesDisallowPayerSequenceEditInd = 13902
+    RequireInsVerification = 13903
+    SARADEFAULT = 13904
+    DIAGDEFAULT = 13905
+    ZTEDEFAULT = 13906
+    PracticeGlobalMedicalPaymentCopays = 13907
+    gppBILL_UNASSOCIATED = 13908
 End Enum
