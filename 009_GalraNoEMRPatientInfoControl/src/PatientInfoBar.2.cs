@@ -876,9 +876,9 @@ namespace GalraNo.EMR.PatientInfoControl
 				pnlTemplateLinks.Location = p;
 			}
 
-			if (ToggleInfoBarView != null)
+			if (ToggleViewEvent != null)
 			{
-				ToggleInfoBarView(this, null);
+				ToggleViewEvent(this, null);
 			}
 		}
 

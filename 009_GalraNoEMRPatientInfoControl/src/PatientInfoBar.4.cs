@@ -917,7 +917,7 @@ namespace GalraNo.EMR.PatientInfoControl
             {
                 // Without a handler to pass the URL to, nothing is requested and no message is
                 // shown.
-                if (bi == null)
+                if (LaunchXchangeModuleEvent == null)
                     return;
 
                 // get Uri
@@ -1005,7 +1005,7 @@ namespace GalraNo.EMR.PatientInfoControl
                         if (!string.IsNullOrEmpty(response.url))
                         {
                             // launch Xchange
-                            bi.Invoke(this, response.url);
+                            LaunchXchangeModuleEvent.Invoke(this, response.url);
                             // The stored activity date is only moved forward when there was
                             // pending share data; with nothing pending, the next request still
                             // starts from the earlier date.

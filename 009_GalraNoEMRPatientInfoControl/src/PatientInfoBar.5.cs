@@ -219,23 +219,23 @@ namespace GalraNo.EMR.PatientInfoControl
         /// </summary>
         private void lblPatientName_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
         {
-            if (EditDemographicsClicked != null)
+            if (LaunchModifyPatientEvent != null)
             {
-                EditDemographicsClicked(this, null);
+                LaunchModifyPatientEvent(this, null);
             }
         }
 
         private void lblGender_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
         {
-            if (EditDemographicsClicked != null)
+            if (LaunchModifyPatientEvent != null)
             {
-                EditDemographicsClicked(this, null);
+                LaunchModifyPatientEvent(this, null);
             }
         }
 
         private void lblOBGYNDetail_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
         {
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
                 string templateName;
                 // The label text decides which template opens: the OB/GYN details template when it
@@ -246,13 +246,13 @@ namespace GalraNo.EMR.PatientInfoControl
                     // CheckTemplateAccess takes the name by ref and may change it; the returned
                     // name, not the constant, is what gets opened.
                     if (!CheckTemplateAccess(ref templateName)) return;
-                    InvokeNoteTemplate(false, templateName);
+                    LaunchTemplateEvent(false, templateName);
                 }
                 else
                 {
                     string templName = BirthHistoryTemplateName;
                     if (!CheckTemplateAccess(ref templName)) return;
-                    InvokeNoteTemplate(false, templName);
+                    LaunchTemplateEvent(false, templName);
                 }
             }
         }
@@ -261,9 +261,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = StickyNotesTemplateName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -271,9 +271,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = ReferringProviderTemplateName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -281,9 +281,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = HIPAATemplateName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -291,9 +291,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = AdvanceDirectivesTemplateName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -301,9 +301,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = ScreeningSummaryTemplateName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -311,9 +311,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = m_settings.PopupTemplate1ShortName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -321,9 +321,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = m_settings.PopupTemplate2ShortName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -331,9 +331,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = m_settings.PopupTemplate3ShortName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -348,9 +348,9 @@ namespace GalraNo.EMR.PatientInfoControl
                 return;
 
             // check if the control has any events to trigger - will likely be null
-            if (button_Allergy_Launch_Modal != null)
+            if (LaunchAllergyModuleEvent != null)
             {
-                button_Allergy_Launch_Modal(this, null);
+                LaunchAllergyModuleEvent(this, null);
             }
         }
 
@@ -364,11 +364,11 @@ namespace GalraNo.EMR.PatientInfoControl
                 !m_canModifyDiagnoses)
                 return;
 
-            if (ProblemAndDiagnosesLaunchModal != null)
+            if (LaunchDiagnosisModuleEvent != null)
             {
                 // The second argument selects which tab the shared modal opens on: 0 here for
                 // problems, 1 from the diagnoses button.
-                ProblemAndDiagnosesLaunchModal(this, 0);
+                LaunchDiagnosisModuleEvent(this, 0);
             }
         }
 
@@ -379,9 +379,9 @@ namespace GalraNo.EMR.PatientInfoControl
                 !m_canModifyDiagnoses)
                 return;
 
-            if (ProblemAndDiagnosesLaunchModal != null)
+            if (LaunchDiagnosisModuleEvent != null)
             {
-                ProblemAndDiagnosesLaunchModal(this, 1);
+                LaunchDiagnosisModuleEvent(this, 1);
             }
         }
 
@@ -395,9 +395,9 @@ namespace GalraNo.EMR.PatientInfoControl
                 !m_canModifyMedications)
                 return;
 
-            if (MedicationLaunchModal != null)
+            if (LaunchMedicationModuleEvent != null)
             {
-                MedicationLaunchModal(this, null);
+                LaunchMedicationModuleEvent(this, null);
             }
         }
 
@@ -475,9 +475,9 @@ namespace GalraNo.EMR.PatientInfoControl
         /// </summary>
         private void btnEmail_Click(object sender, EventArgs e)
         {
-            if (EmailClicked != null)
+            if (SendEmailEvent != null)
             {
-                EmailClicked(this, EventArgs.Empty);
+                SendEmailEvent(this, EventArgs.Empty);
             }
         }
 
@@ -490,7 +490,7 @@ namespace GalraNo.EMR.PatientInfoControl
             // The phone template depends on the encounter's specialty, so without an encounter
             // nothing opens.
             if (string.IsNullOrEmpty(EncounterId)) return;
-            if (InvokeNoteTemplate == null) return;
+            if (LaunchTemplateEvent == null) return;
 
             string specialty = string.Empty;
             try
@@ -513,14 +513,14 @@ namespace GalraNo.EMR.PatientInfoControl
                 if (!m_doesEyeTelephoneCallExist) return;
                 string templateName = EyeTelephoneCallTemplateName;
                 if (!CheckTemplateAccess(ref templateName)) return;
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
             else  // Rest of the specialities
             {
                 if (!m_doesTelephoneCallExist) return;
                 string templateName = TelephoneCallTemplateName;
                 if (!CheckTemplateAccess(ref templateName)) return;
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -531,9 +531,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = TaskingTemplateName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 
@@ -544,9 +544,9 @@ namespace GalraNo.EMR.PatientInfoControl
         {
             string templateName = PatientTrackingTemplateName;
             if (!CheckTemplateAccess(ref templateName)) return;
-            if (InvokeNoteTemplate != null)
+            if (LaunchTemplateEvent != null)
             {
-                InvokeNoteTemplate(false, templateName);
+                LaunchTemplateEvent(false, templateName);
             }
         }
 

@@ -41,6 +41,15 @@ Module ICSReportConstants
 End Module
 
 Namespace Global.GalraNo.Epm
+    ' The productivity-filed report adds three of these together as one column format. No source
+    ' gives their values (the report's copy with literals sets 101 for the sum, which none of
+    ' them can be told apart in), so they take 10001-10003, outside every 170 TransTypeFormat code.
+    Public Enum ColDataType As Short
+        eSQLDateLocal = 10001
+        eASCDateMMDDYYYY = 10002
+        eSQLIMG = 10003
+    End Enum
+
     Public Enum TempTableType
         Activity = Global.GalraNo.Epm.Components.Reports.Misc.ReportTempTbls.mmCustomTempTbl
         Practice = Global.GalraNo.Epm.Components.Reports.Misc.ReportTempTbls.mmPracticeTempTbl
@@ -88,6 +97,16 @@ Public Enum eFilterSQLStmt As Short
     ' SQLStatement is the index of the statement a filter is added to (010 frmRptDesigner.25);
     ' these filters use the aliases pii and d of gacTransTS(2), as the other reports' filters use 2.
     geSecondarySQL = 2
+    ' The document-side practice filter (d.practice_id). No source gives this statement's index,
+    ' and the d alias stands in more than one statement, so it takes 201, outside every statement
+    ' index the part's reports use (1-11).
+    ePreTbl = 201
+End Enum
+
+' The provider signature report's date filter type. No source gives its value, so it takes 202,
+' outside the 037 DateComboSelections codes the filter form reads from DateType (a Byte).
+Public Enum eDateType As Byte
+    giDT_Daily = 202
 End Enum
 
 Public Enum eSortBreakColType As Byte
@@ -101,3 +120,12 @@ Public Enum eFormatColumn As Short
     esUserObjButton = 16 ' name columns: 16
     eTimeStamp = 101    ' timestamp columns with their _tz: 101 (170 mmFormatDateTimeDateTimeTZ)
 End Enum
+
+Namespace Global.GalraNo.Epm.Components.Reports.FilterFields
+    ' The productivity-filed report's date filter type. No source gives AllDates' value (the
+    ' report's copy with literals sets 5, the current month, which the name does not mean), so it
+    ' takes 201, outside the 037 DateComboSelections codes the filter form reads from DateType.
+    Public Enum DateFilterType As Byte
+        AllDates = 201
+    End Enum
+End Namespace

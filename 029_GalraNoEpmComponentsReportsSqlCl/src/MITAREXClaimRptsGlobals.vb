@@ -32,6 +32,8 @@ Module MITAREXClaimRptsGlobals
     Public Enum eAlignType As Byte
         Left = 0    ' mmReportAlignLeft; modClaimStatus4050.vb sets DT_LEFT on the same columns
         Right = 2   ' mmReportAlignRight
+        ' No source gives CenterLeft's value (the host knows 0-3 only), so it takes 201, outside them.
+        CenterLeft = 201
     End Enum
 
     ''' <summary>MITAREXReportColumns.FilterType (modClaimStatus).</summary>

@@ -275,7 +275,7 @@ UI_ErrorHandler:
             irc = Common.modCommon.gcMisc.Process(Common.modCommon.gcODBC.DBLoadArray(mcTrans, s, lcols, lrows))
 
             With sprCmnQuestions
-                .ClearRange(.Col = 1, .Row = 1, .MaxCol, .MaxRow)
+                .ClearRange(.Col = 1, .Row = 1, .MaxCol, .MaxRow, False)
             End With
             Call FormatSpreadCmnQuestions()
             Call FormatSpreadCmnAnswers()
@@ -1031,12 +1031,12 @@ UI_ErrorHandler:
                     moTrans(1) = cboOrderingProvider
                     moTrans(2) = cboCertificationTyoe
                     moTrans(3) = txtCertificationDate
-                    .FormatCol(3) = GalraNo.Epm.Components.Odbc.TransTypeFormat.Str + GalraNo.Epm.Components.Odbc.TransTypeFormat.FmtDat
+                    .FormatCol(3) = GalraNo.Epm.Components.Odbc.TransTypeFormat.Str + GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateBizDocsList
                     moTrans(4) = txtHeight
                     moTrans(5) = txtWeight
                     moTrans(6) = txtMaxMonths
                     moTrans(7) = txtSigDate
-                    .FormatCol(7) = GalraNo.Epm.Components.Odbc.TransTypeFormat.Str + GalraNo.Epm.Components.Odbc.TransTypeFormat.FmtDat
+                    .FormatCol(7) = GalraNo.Epm.Components.Odbc.TransTypeFormat.Str + GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateBizDocsList
                 End With
                 irc = Common.modCommon.gcMisc.Process(Common.modCommon.gcODBC.DBTransSingle(moTrans, mcTrans))
                 msCmnFormNbr = mcTrans.Vars(1)
@@ -1119,7 +1119,7 @@ UI_ErrorHandler:
 
             'Clear and reformat spread question section
             With Me.sprCmnQuestions
-                .ClearRange(.Col = 1, .Row = 1, .MaxCol, .MaxRow)
+                .ClearRange(.Col = 1, .Row = 1, .MaxCol, .MaxRow, False)
             End With
             Call FormatSpreadCmnQuestions()
             Call FormatSpreadCmnAnswers()
