@@ -50,6 +50,12 @@ namespace GalraNo.Data
 
         public int ReferenceId { get; private set; }
 
+        /// <summary>The time between two server times.</summary>
+        public static TimeSpan operator -(ServerDateTime later, ServerDateTime earlier)
+        {
+            return later.ServerTime - earlier.ServerTime;
+        }
+
         /// <summary>Short name of the zone of the time (this machine's zone).</summary>
         public string Abbreviation
         {

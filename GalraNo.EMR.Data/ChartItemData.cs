@@ -132,13 +132,40 @@ namespace GalraNo.EMR.Data
         }
     }
 
-    /// <summary>A person's name (person).</summary>
+    /// <summary>A person's name, demographics and contact details (person).</summary>
     public class PersonData
     {
         public string PersonId { get; set; }
         public string LastName { get; set; }
         public string FirstName { get; set; }
         public string MiddleName { get; set; }
+        public string Prefix { get; set; }
+        public string Suffix { get; set; }
+        public string NickName { get; set; }
+        public string PersonNumber { get; set; }
+        /// <summary>The birth date as yyyyMMdd.</summary>
+        public string DateOfBirth { get; set; }
+        public string Sex { get; set; }
+        public string Language { get; set; }
+        public bool IsDeceased { get; set; }
+        public string AddressLine1 { get; set; }
+        public string AddressLine2 { get; set; }
+        public string City { get; set; }
+        public string State { get; set; }
+        public string Zip { get; set; }
+        public string HomePhone { get; set; }
+        public string DayPhone { get; set; }
+        public string AltPhone { get; set; }
+        public string SecHomePhone { get; set; }
+        public string CellPhone { get; set; }
+        public string EmailAddress { get; set; }
+        /// <summary>The order in which the person wants to be contacted, a letter a way (H home, D day, A alternate, S second home, C cell, E e-mail...).</summary>
+        public string ContactSequence { get; set; }
+        public string ImageId { get; set; }
+        public Guid? PrimaryCareProviderId { get; set; }
+        public DateTime ModifyTimestamp { get; set; }
+        /// <summary>The time zone reference of ModifyTimestamp.</summary>
+        public int ModifyTimestampTimeZone { get; set; }
     }
 
     public static class PersonDataHelper
@@ -147,17 +174,45 @@ namespace GalraNo.EMR.Data
         public static PersonData SearchByPersonId(string personId)
         {
             using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
-            using (SmartDataReader reader = new SmartDataReader("SELECT person_id, last_name, first_name, middle_name FROM person WHERE person_id = @person_id",
+            using (SmartDataReader reader = new SmartDataReader("SELECT person_id, last_name, first_name, middle_name, prefix, suffix, nickname, person_nbr, "
+                + "date_of_birth, sex, language, expired_ind, address_line_1, address_line_2, city, state, zip, home_phone, day_phone, alt_phone, "
+                + "sec_home_phone, cell_phone, email_address, contact_sequence, image_id, primarycare_prov_id, modify_timestamp, modify_timestamp_tz "
+                + "FROM person WHERE person_id = @person_id",
                 client, new SmartParam("@person_id", personId)))
             {
                 if (!reader.Read())
                     return null;
+                Guid pcp;
                 return new PersonData
                 {
                     PersonId = reader["person_id"].ToString(),
                     LastName = reader["last_name"].ToString(),
                     FirstName = reader["first_name"].ToString(),
-                    MiddleName = reader["middle_name"].ToString()
+                    MiddleName = reader["middle_name"].ToString(),
+                    Prefix = reader["prefix"].ToString(),
+                    Suffix = reader["suffix"].ToString(),
+                    NickName = reader["nickname"].ToString(),
+                    PersonNumber = reader["person_nbr"].ToString(),
+                    DateOfBirth = reader["date_of_birth"].ToString(),
+                    Sex = reader["sex"].ToString(),
+                    Language = reader["language"].ToString(),
+                    IsDeceased = reader["expired_ind"].ToString() == "Y",
+                    AddressLine1 = reader["address_line_1"].ToString(),
+                    AddressLine2 = reader["address_line_2"].ToString(),
+                    City = reader["city"].ToString(),
+                    State = reader["state"].ToString(),
+                    Zip = reader["zip"].ToString(),
+                    HomePhone = reader["home_phone"].ToString(),
+                    DayPhone = reader["day_phone"].ToString(),
+                    AltPhone = reader["alt_phone"].ToString(),
+                    SecHomePhone = reader["sec_home_phone"].ToString(),
+                    CellPhone = reader["cell_phone"].ToString(),
+                    EmailAddress = reader["email_address"].ToString(),
+                    ContactSequence = reader["contact_sequence"].ToString(),
+                    ImageId = reader["image_id"].ToString(),
+                    PrimaryCareProviderId = Guid.TryParse(reader["primarycare_prov_id"].ToString(), out pcp) ? pcp : (Guid?)null,
+                    ModifyTimestamp = reader["modify_timestamp"].IsNull ? DateTime.MinValue : reader["modify_timestamp"].GetDateTime(),
+                    ModifyTimestampTimeZone = reader["modify_timestamp_tz"].IsNull ? 0 : reader["modify_timestamp_tz"].GetInt32()
                 };
             }
         }

@@ -14,7 +14,14 @@ namespace GalraNo.EMR.Data
         PAQ_VIEW_ACROSS_PRACTICES = 2401,
         XTIMAGE_DLG_PATH = 2402,
         APPLICATION_TEMP_PATH = 2403,
-        DocCachePath = 2404
+        DocCachePath = 2404,
+        // Preferences the patient banner (009) reads; no source gives their preference_id, so each takes a new
+        // number that no other key uses.
+        OutcomesWeightCode = 900001,
+        LastRecordedWeightKG = 900002,
+        LastRecordedWeightLB = 900003,
+        SeverityTriageDisplaySystemMetric = 900004,
+        GalraNoShareAddress = 900005
     }
 
     /// <summary>

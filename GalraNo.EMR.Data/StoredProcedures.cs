@@ -19,6 +19,21 @@ namespace GalraNo.EMR.Data
             }
         }
 
+        /// <summary>Whether the patient is marked as taking no active medications ("Y") in the practice, or in any practice of the enterprise for an enterprise chart.</summary>
+        public static bool GetNoActiveMedsInd(string personId, string practiceId, bool isEnterpriseChart, string enterpriseId)
+        {
+            Guid person;
+            if (!Guid.TryParse(personId, out person))
+                return false;
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                return client.ExecuteSmartValue("SELECT COUNT(*) FROM patient WHERE person_id = @person_id AND enterprise_id = @enterprise_id "
+                    + "AND (@enterprise_chart = 'Y' OR practice_id = @practice_id) AND no_active_meds_ind = 'Y'",
+                    new SmartParam("@person_id", person), new SmartParam("@enterprise_id", enterpriseId),
+                    new SmartParam("@enterprise_chart", isEnterpriseChart ? "Y" : "N"), new SmartParam("@practice_id", practiceId)).GetInt32() > 0;
+            }
+        }
+
         /// <summary>Whether the database holds a procedure of that name.</summary>
         public static bool IsStoredProcedureExists(string name)
         {

@@ -33,6 +33,10 @@ namespace GalraNo.EMR.Security
         public const int IDDMR_HIEDOCUMENTS = 107;
         public const int IDDMR_PROBLIST = 108;
         public const int IDDMR_MEDICATION = 109;
+        // Positions the patient banner (009) checks; no source gives their numbers, so each takes a new one.
+        public const int IDDMR_ALERTS = 900001;
+        public const int IDDMR_ALLERGIES = 900002;
+        public const int IDDMR_DATA_NOTIFICATION = 900003;
 
         /// <summary>The signed-in user's token.</summary>
         public static IUserAccessToken Instance { get; set; }

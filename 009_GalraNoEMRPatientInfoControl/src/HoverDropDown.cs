@@ -13,13 +13,13 @@ namespace GalraNo.EMR.PatientInfoControl
         private const int WM_RBUTTONDOWN = 0x204;
         private const int WM_RBUTTONUP = 0x205;
 
-        private LinkLabel m_mouseMoveArea;
+        private Control m_mouseMoveArea;
         private Rectangle m_rectLabel;
         private Rectangle m_rectMousePos;
 
         #region Constructors
 
-        public HoverDropDown(LinkLabel mouseMoveArea)
+        public HoverDropDown(Control mouseMoveArea)
         {
             m_mouseMoveArea = mouseMoveArea;
 

@@ -3,10 +3,11 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
+using GalraNo.EMR.PatientInfoControl;
 
-namespace GalraNo.EMR.PatientInfoControl
+namespace GalraNo.Controls
 {
-    public class HoverTableControl : UserControl
+    public partial class HoverTableControl : UserControl
     {
         private System.ComponentModel.IContainer components;
         private DataGridView dgDataGrid;

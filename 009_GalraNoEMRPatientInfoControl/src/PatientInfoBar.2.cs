@@ -358,7 +358,7 @@ namespace GalraNo.EMR.PatientInfoControl
 
 			bool refreshNoKnownAllergies =
 				fullRefresh ||
-				TablesWereUpdated(() => PatientInfoDataAccess.GetAllergyData(CurrentEnv.person_id, out m_otherNoKnownCodes), tableNames);
+				TablesWereUpdated(() => PatientInfoDataAccess.GetAllergyData(CurrentEnv.person_id, ref m_otherNoKnownCodes), tableNames);
 
 			// Problems
 			bool refreshProblems =

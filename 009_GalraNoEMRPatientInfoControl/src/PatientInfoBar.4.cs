@@ -522,7 +522,7 @@ namespace GalraNo.EMR.PatientInfoControl
             {
                 case DemographicPatientInfo.MRN:
                     UpdateLabelPositions(this.lblMRNHeader, this.lblMRN, headerLocation);
-                    this.lblMRN.Text = this.GetDisplayMRN();
+                    this.lblMRN.Text = GetDisplayMRN();
                     break;
 
                 case DemographicPatientInfo.Insurance:
@@ -571,7 +571,7 @@ namespace GalraNo.EMR.PatientInfoControl
                         break;
                     }
 
-                    lblParent.Text = this.GetDisplayParentGuardianName(personData);
+                    lblParent.Text = GetDisplayParentGuardianName(personData);
 
                     // update UI
                     this.lblParentHeader.Visible = !string.IsNullOrEmpty(this.lblParent.Text);

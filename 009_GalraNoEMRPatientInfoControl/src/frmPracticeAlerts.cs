@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using GalraNo.EMR.PatientInfoControl.Extensions;
 using GalraNo.Epm.Components.Alerts;
 using GalraNo.Epm.Components.Alerts.Rules;
-using GalraNo.ExceptionHandler;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
 using System.Collections.Generic;

@@ -369,6 +369,8 @@ Public Enum SourceApplication
 	ngEMR = ngSourceEMR
 	snxEMR = ngSourceEMR
 	ngSourceEHR = ngSourceEMR
+	' The EHR patient banner's name (009) for the clinical source.
+	EHR = ngSourceEMR
 	AppPM = ngSourceEPM
 	Optika = ngSourceOptik
 	ngSourceNone = ngSourceUndefined

@@ -39,5 +39,14 @@ namespace GalraNo.EMR.Cache
 
         /// <summary>Whether queue items may be accepted only once they are completed (final sign-off).</summary>
         public static bool bAllowFinalSignOffOnly;
+
+        /// <summary>Whether people's names show their suffix and prefix.</summary>
+        public static bool bSuffixPrefixEnabled;
+
+        /// <summary>Whether the practice has the patient portal; the patient banner then reads the patient's enrollment.</summary>
+        public static bool bIsNextMDEnabled;
+
+        /// <summary>Whether the current patient has medication alerts (the host window colours its alert mark by it).</summary>
+        public static bool bMedicationAlerts;
     }
 }

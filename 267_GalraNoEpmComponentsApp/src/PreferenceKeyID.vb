@@ -1661,4 +1661,7 @@ Public Enum PreferenceKeyID As Integer
     ZTEDEFAULT = 13906
     PracticeGlobalMedicalPaymentCopays = 13907
     gppBILL_UNASSOCIATED = 13908
+    ' A practice preference the EHR patient banner (009) reads for the EPM system alerts; no source gives
+    ' its number, so it takes a new one that no member above uses.
+    PF_CHK_RESOURCE_SCHEDULING = 900001
 End Enum

@@ -46,6 +46,16 @@ namespace GalraNo.EMR.Data.Common
             return (user.FirstName + " " + (string.IsNullOrEmpty(user.MiddleInitial) ? "" : user.MiddleInitial + ". ") + user.LastName).Trim();
         }
 
+        /// <summary>Whether the user may set up the practice's alert types and messages (alert_managers).</summary>
+        public bool CanUserManageAlerts(int userId, string practiceId)
+        {
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                return client.ExecuteSmartValue("SELECT COUNT(*) FROM alert_managers WHERE user_id = @user_id AND practice_id = @practice_id",
+                    new SmartParam("@user_id", userId), new SmartParam("@practice_id", practiceId)).GetInt32() > 0;
+            }
+        }
+
         public UserData GetUserData(int userId)
         {
             UserData user;

@@ -28,13 +28,14 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridBand Band { get; }
     }
     public delegate void InitializeLayoutEventHandler(object sender, InitializeLayoutEventArgs e);
+    public delegate void DoubleClickRowEventHandler(object sender, DoubleClickRowEventArgs e);
 
     /// <summary>The filter conditions set on one column.</summary>
     public class ColumnFilter
     {
         internal ColumnFilter(UltraGridColumn column) { Column = column; }
         public UltraGridColumn Column { get; }
-        public System.Collections.Generic.List<object> FilterConditions { get; } = new System.Collections.Generic.List<object>();
+        public FilterConditionsCollection FilterConditions { get; } = new FilterConditionsCollection();
     }
 
     public class AfterRowFilterChangedEventArgs : EventArgs
@@ -143,7 +144,7 @@ namespace Infragistics.Win.UltraWinGrid
         public event EventHandler<AfterColPosChangedEventArgs> AfterColPosChanged;
         public event EventHandler<BeforeColPosChangedEventArgs> BeforeColPosChanged;
         public event EventHandler<DoubleClickCellEventArgs> DoubleClickCell;
-        public event EventHandler<DoubleClickRowEventArgs> DoubleClickRow;
+        public event DoubleClickRowEventHandler DoubleClickRow;
         public event EventHandler<DoubleClickHeaderEventArgs> DoubleClickHeader;
         public event EventHandler<BeforeColRegionScrollEventArgs> BeforeColRegionScroll;
         public event EventHandler<ColScrollRegionEventArgs> AfterColRegionScroll;

@@ -40,7 +40,7 @@ namespace Infragistics.Win.UltraWinGrid
     public enum RowSizing { Default, Fixed, Free, Sychronized, AutoFixed, AutoFree }
     public enum RowSizingArea { Default, RowSelectorsOnly, RowBordersOnly, EntireRow }
     public enum SupportDataErrorInfo { None, RowsOnly, CellsOnly, RowsAndCells }
-    public enum ColumnStyle { Default, Edit, EditButton, DropDown, DropDownList, DropDownValidate, DropDownCalendar, CheckBox }
+    public enum ColumnStyle { Default, Edit, EditButton, DropDown, DropDownList, DropDownValidate, DropDownCalendar, CheckBox, Image }
     public enum UltraGridAction { EnterEditMode, ExitEditMode, ToggleDropdown, CloseDropdown, NextCell, PrevCell, NextRow, PrevRow, CopySelectedCells }
     public enum SortComparisonType { Default, CaseInsensitive, CaseSensitive }
     public enum FilterComparisonType { Default, CaseInsensitive, CaseSensitive }
@@ -383,6 +383,7 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Exists(string key) => List.Any(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase));
         public int IndexOf(UltraGridColumn column) => List.IndexOf(column);
         public UltraGridColumn Add(string key) { var c = new UltraGridColumn(band, key, typeof(object), false); List.Add(c); return c; }
+        public UltraGridColumn Add(string key, string caption) { var c = Add(key); c.Header.Caption = caption; return c; }
         /// <summary>Design-time columns (UltraGridColumn), added unbound unless the band already has them.</summary>
         public void AddRange(object[] columns)
         {
@@ -704,7 +705,8 @@ namespace Infragistics.Win.UltraWinGrid
         public bool HasPrevSibling() => GetSibling(SiblingRow.Previous) != null;
         public bool IsExpanded => Expanded;
         public bool IsGroupByRow => false;
-        public bool IsFilteredOut => false;
+        /// <summary>Whether a condition of the band's column filters leaves the row out.</summary>
+        public bool IsFilteredOut => Band != null && Band.FiltersOut(this);
         /// <summary>Hidden itself or filtered out.</summary>
         public bool HiddenResolved => Hidden || IsFilteredOut;
         /// <summary>The row's place among the rows shown (expanded child rows included), or -1.</summary>
