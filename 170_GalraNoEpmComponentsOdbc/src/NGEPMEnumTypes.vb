@@ -31,6 +31,10 @@ Public Enum DBMSList
     ' Person lookup (094): names its screens use.
     OLEDB = 9401
     Sql = ngSqlServer
+    ' Another version's names (029 Sql.Claims). AE has no counterpart here: it takes a number of
+    ' its own, which only needs to be unique.
+    MSACCESS = ngAccess
+    Ae = 29001
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.

@@ -536,6 +536,13 @@ Public Enum TransTypeFormat
     ' query and comparison; DBFormat's default case handles them.
     DATE_TIME_FOR_SQL = 13901
     DATE_SCHEDULE_FOR_SQL = 13902
+    ' Another version's names (029 Sql.Claims): a patient name put together from its parts and a
+    ' char(8) date (the 4010 remittance report sets 16 and 13 on the same columns), and a phone format.
+    gcFormatName = mmFormatFullName
+    FormatName = mmFormatFullName
+    [Date] = mmFormatDateChar8
+    FormatMMDDYYYY = mmFormatDateChar8
+    PhoneNumber = mmFormatPhone
 End Enum
 
 'Sets the type of signature format that is to be used.
