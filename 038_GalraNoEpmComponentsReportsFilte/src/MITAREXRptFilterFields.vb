@@ -140,4 +140,28 @@ Public Class MITAREXRptFilterFields
         End Set
     End Property
 
+    ''' <summary>
+    ''' Codes the general reports (082 Sql.General) set under these names: a column's FilterType (134
+    ''' ReportFilterType), a filter's DataType (134 ReportFilterFields), its SQLStatement (the step the
+    ''' filter is added to) and the statements' FilterSQLType (134 ReportSQL).
+    ''' </summary>
+    Public Enum FilterTypes As Byte
+        eDateField = 2              ' mmReportDateType
+        eAmountField = 5            ' mmReportMoneyType
+        eTextField = 6              ' mmReportCharType
+    End Enum
+    Public Enum FilterDataTypes As Short
+        FILTER_DATE = 1                         ' mmDateFilter
+        FILTER_SINGLE_SELECT_BY_NAME = 19       ' mmEligRefStatusFilter (the statuses)
+        FILTER_MULTI_SELECT_BY_NAME = 20        ' mmEligRefTypeFilter (the inquiry types)
+        FILTER_DB_ID = 21                       ' mmTabFilter: the temp-table filter
+        FILTER_RESP_STATUS_SELECT_BY_NAME = 47  ' mmEligRefRespStatusFilter
+    End Enum
+    Public Enum TargetTransaction As Short
+        TRANS_CH = 2                ' the eligibility referral insert (alias m)
+    End Enum
+    Public Enum FilterSQLTypes As Byte
+        FILTER_SQL_NONE = 1         ' mmReportStandardSQL, as every report sets it
+    End Enum
+
 End Class

@@ -415,7 +415,7 @@ Module NGEPMEligRefRecon
             .ColumnName = "Response Status"
             .ColumnWidth = 80
             .FilterColumn = "resp_status_desc"
-            .SQLStatement = "28"
+            .SQLStatement = "11"
             .ColumnAlias = 2111
             .FilterType = 1
         End With

@@ -53,10 +53,10 @@ Module modDataInteg
 		' Each prefix asks GetRptTempTableName for its own table name. The FA table gathers every
 		' error row, CO holds cob counts, AP holds encounters under open approval tasks, and PR is
 		' only read.
-		lsFAFile = modReport.gcReportMisc.GetRptTempTableName("FA")
-		lsPRFile = modReport.gcReportMisc.GetRptTempTableName("PR")
-		lsCOFILE = modReport.gcReportMisc.GetRptTempTableName("CO")
-		lsApprovals = modReport.gcReportMisc.GetRptTempTableName("AP")
+		lsFAFile = MITAREXGeneralRptsGlobals.gcReportMisc.GetRptTempTableName("FA")
+		lsPRFile = MITAREXGeneralRptsGlobals.gcReportMisc.GetRptTempTableName("PR")
+		lsCOFILE = MITAREXGeneralRptsGlobals.gcReportMisc.GetRptTempTableName("CO")
+		lsApprovals = MITAREXGeneralRptsGlobals.gcReportMisc.GetRptTempTableName("AP")
 		With gacTempTbls(1)
 			.TempTblName = lsFAFile
 			.TempTblType = 1

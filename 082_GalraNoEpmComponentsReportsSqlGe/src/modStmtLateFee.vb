@@ -40,7 +40,7 @@ Module modStmtLateFee
             gayFilterSQLType(i) = 1
         Next i
         'Insert 1: Creates the Temp Table
-        gacTransTS(1).Sql = gcODBC.CreateTempTableConversion(sDyn_Tempt) _
+        gacTransTS(1).Sql = gcODBC.CreateTempTableConversion(sDyn_Tempt, Nothing) _
                             & "(" _
                             & "practice_id char(4) NOT NULL," _
                             & "practice_name VARCHAR(40) NULL," _

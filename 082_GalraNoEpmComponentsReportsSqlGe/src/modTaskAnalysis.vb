@@ -90,7 +90,7 @@ Module modTaskAnalysis
 
         Dim sTempTbl As String
         'Gather task open counts
-        sTempTbl = gcODBC.CreateTempTableConversion(sTempTskLast) & _
+        sTempTbl = gcODBC.CreateTempTableConversion(sTempTskLast, Nothing) & _
             " (practice_id char(4) null, " & _
             "task_id uniqueidentifier null, " & _
             "source_type char(2) null, " & _
@@ -189,7 +189,7 @@ Module modTaskAnalysis
         sTempTbl = sTempTbl & "GROUP BY t.practice_id, task_id, t.task_source_type, t.task_type_id, t.task_subgrouping1_id, t.task_subgrouping2_id  "
         gacTransTS(7).Sql = sTempTbl
 
-        sTempTbl = gcODBC.CreateTempTableConversion(sTempTskLastUsr) & _
+        sTempTbl = gcODBC.CreateTempTableConversion(sTempTskLastUsr, Nothing) & _
             " (practice_id char(4) null, " & _
             "practice_name varchar(40) null, " & _
             "source_type char(2) null, " & _

@@ -8,7 +8,7 @@ Partial Friend Module modTasks
     ''' columns. With btaskdetail True, the work goes to NorbeNiaApproval instead and none of these
     ''' arrays is touched here.
     ''' </summary>
-    Public Sub NorbeNia(ByRef btaskdetail As Boolean)
+    Public Sub NGSetupTasks(ByRef btaskdetail As Boolean)
         Dim i As Short
         Dim lsStartDate As String
         Dim lsEndDate As String
@@ -26,7 +26,7 @@ Partial Friend Module modTasks
         Dim ltblSF As String
         Dim ltblSS As String
         If btaskdetail = True Then
-            NorbeNiaApproval()
+            NGSetupTasksApproval()
             Exit Sub
         End If
         ' Both bounds are today's date as YYYYMMDD. They become the default of every date-range
@@ -66,68 +66,68 @@ Partial Friend Module modTasks
             ' Slot 1 is the report table that statement 1 creates. Slots 2 to 13 are the list
             ' tables joined by the filters.
             .TempTblName = ltblFA
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.FA
+            .TempTblType = Dissimilar.FA
             .TempTblAll = True
         End With
         With gacTempTbls(2)
             .TempTblName = ltblPR
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.PR
+            .TempTblType = Dissimilar.PR
             ' PR is the only list with TempTblAll False.
             .TempTblAll = False
         End With
         With gacTempTbls(3)
             .TempTblName = ltblTT
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.TT
+            .TempTblType = Dissimilar.TT
             .TempTblAll = True
         End With
         With gacTempTbls(4)
             .TempTblName = ltblST
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.ST
+            .TempTblType = Dissimilar.ST
             .TempTblAll = True
         End With
         With gacTempTbls(5)
             .TempTblName = ltblPI
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.PI
+            .TempTblType = Dissimilar.PI
             .TempTblAll = True
         End With
         With gacTempTbls(6)
             .TempTblName = ltblTY
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.TY
+            .TempTblType = Dissimilar.TY
             .TempTblAll = True
         End With
         With gacTempTbls(7)
             .TempTblName = ltblCB
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.CB
+            .TempTblType = Dissimilar.CB
             .TempTblAll = True
         End With
         With gacTempTbls(8)
             .TempTblName = ltblAS
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.AS
+            .TempTblType = Dissimilar.AS
             .TempTblAll = True
         End With
         With gacTempTbls(9)
             .TempTblName = ltblLO
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.LO
+            .TempTblType = Dissimilar.LO
             .TempTblAll = True
         End With
         With gacTempTbls(10)
             .TempTblName = ltblAP
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.AP
+            .TempTblType = Dissimilar.AP
             .TempTblAll = True
         End With
         With gacTempTbls(11)
             .TempTblName = ltblSF
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.SF
+            .TempTblType = Dissimilar.SF
             .TempTblAll = True
         End With
         With gacTempTbls(12)
             .TempTblName = ltblSS
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.SS
+            .TempTblType = Dissimilar.SS
             .TempTblAll = True
         End With
         With gacTempTbls(13)
             .TempTblName = ltblPrefA
-            .TempTblType = MITAREXGeneralRptsGlobals.gcReportMisc.PrefA
+            .TempTblType = Dissimilar.PrefA
             .TempTblAll = True
         End With
 

@@ -80,4 +80,24 @@ Public Class BelraVo
     End Set
   End Property
 
+  ''' <summary>
+  ''' TempTblType (and, as text, a filter's TabType) under the names the general reports (082
+  ''' Sql.General) use; 134 ReportTempTbls. Members marked unique have no source for their number.
+  ''' </summary>
+  Public Enum TempTableTypes As Byte
+    PRACTICE_FILTER = 6                 ' mmPracticeTempTbl
+    LOCATION_FILTER = 12                ' mmLocationTempTbl
+    PAYER_FILTER = 13                   ' mmPayerTempTbl
+    PROVIDER_GROUP_1_FILTER = 43        ' mmProviderSubgrouping1TempTbl
+    PROVIDER_GROUP_2_FILTER = 44        ' mmProviderSubgrouping2TempTbl
+    PAYER_SUB_GROUPING_1_FILTER = 62    ' mmPayerSubGrouping1TempTbl
+    PAYER_SUB_GROUPING_2_FILTER = 63    ' mmPayerSubGrouping2TempTbl
+    STRING_CHARACTER = 1                ' mmCustomTempTbl: the report-rows table
+    STRING_ASSOCIATION = 253            ' unique
+  End Enum
+  Public Enum gclsTempTblTypeEnum As Byte
+    gcTempTblStandard = 1               ' mmCustomTempTbl: the report-rows table
+    gcTempPracAccntGrpData = 254        ' unique
+  End Enum
+
 End Class

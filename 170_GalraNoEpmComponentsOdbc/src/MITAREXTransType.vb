@@ -590,4 +590,7 @@ Option Explicit On
         cTrans = Nothing
     End Sub
 
+    ''' <summary>The FilterSQLType of a temp-table statement (082 Sql.General): 134 ReportSQL.mmReportStandardSQL.</summary>
+    Public Const kSQLTypeTempTable As Byte = 1
+
 End Class

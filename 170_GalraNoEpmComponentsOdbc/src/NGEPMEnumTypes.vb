@@ -35,6 +35,16 @@ Public Enum DBMSList
     ' its own, which only needs to be unique.
     MSACCESS = ngAccess
     Ae = 29001
+    ' General reports (082 Sql.General): other names for the same systems; Pervasive has none above,
+    ' so it takes 82201 (only unique).
+    SQLSvr = ngSqlServer
+    MSSQL = ngSqlServer
+    MSSQLServer = ngSqlServer
+    dbmsMSSQL = ngSqlServer
+    dbmsOracle = ngOracle
+    odbcORACLE = ngOracle
+    DBMS_ORACLE = ngOracle
+    cePervasive = 82201
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.

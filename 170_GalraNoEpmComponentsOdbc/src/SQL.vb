@@ -543,6 +543,10 @@ Public Enum TransTypeFormat
     [Date] = mmFormatDateChar8
     FormatMMDDYYYY = mmFormatDateChar8
     PhoneNumber = mmFormatPhone
+    ' Another version's names (082 Sql.General); eTT_TimeDate has no source for its number (unique).
+    eTT_DateTime = MMFormatDateTime
+    eTT_CityStateZip = mmFormatStateCityZip
+    eTT_TimeDate = 8445
 End Enum
 
 'Sets the type of signature format that is to be used.

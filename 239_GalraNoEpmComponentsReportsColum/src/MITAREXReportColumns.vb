@@ -159,6 +159,12 @@
         CURRENCY = 5
         ALPHANUMERIC = 6
         TIMESTAMP = 9
+        ' Another version's names (082 Sql.General); FILTER_COLUMN_DEFAULT is no filter (134 mmReportNoFilterType).
+        FILTER_COLUMN_DEFAULT = 1
+        FILTER_COLUMN_DATE = DATE_Renamed
+        FILTER_COLUMN_NUMBER = NUMERIC
+        FILTER_COLUMN_TEXT = ALPHANUMERIC
+        FILTER_COLUMN_DATETIME = TIMESTAMP
     End Enum
 
     ''' <summary>
@@ -735,5 +741,49 @@
     End Property
 
 #End Region
+
+    ''' <summary>
+    ''' Codes the general reports (082 Sql.General) set under these names: FormatCol (170
+    ''' TransTypeFormat), ColumnType (134 ReportFields), ColumnAlign (134 ReportAlignment), the total
+    ''' types (134 ReportTotals) and ColumnWidth. Members marked unique have no source for their number:
+    ''' it only needs to be unique among that property's codes.
+    ''' </summary>
+    Public Enum Formats As Short
+        FMT_NONE = 0                ' mmFormatText
+        FMT_DATE = 2                ' mmFormatDate
+        FMT_NAME = 16               ' mmFormatFullName
+        FMT_PER_NBR = 8442          ' unique
+        FMT_CONTRACTED_PAYER = 8443 ' unique
+        FMT_LONG_DATE = 8444        ' unique
+    End Enum
+    Public Enum TotalTypes As Byte
+        eSumType = 1                ' mmReportSum
+    End Enum
+    Public Enum ColumnDataType As Byte
+        COLUMN_TYPE_PRACTICE_NAME = 4   ' mmReportPracticeName
+        COLUMN_TYPE_ENC_ID = 6          ' mmReportSourceID
+        COLUMN_TYPE_PERS_ID = 7         ' mmReportPersonID
+        COLUMN_TYPE_PER_ID = 7          ' mmReportPersonID
+        COLUMN_TYPE_CHARACTER = 203     ' unique
+        COLUMN_TYPE_STRING = 204        ' unique
+        COLUMN_TYPE_APPT_ID = 206       ' unique
+    End Enum
+    Public Enum ColumnTypes As Byte
+        eIntType = 202              ' unique
+    End Enum
+    Public Enum EColumnType As Byte
+        Subgrouping1 = 30           ' mmReportTaskSubGrp1ID
+        Subgrouping2 = 31           ' mmReportTaskSubGrp2ID
+    End Enum
+    Public Enum ColumnAlignTypes As Byte
+        COLUMN_ALIGN_LEFT_HEADER_LEFT_TEXT = 0  ' mmReportAlignLeft
+    End Enum
+    Public Enum gclsColTypes As Byte
+        gscColDate = 211            ' unique
+        gscColText = 212            ' unique
+    End Enum
+    Public Enum gclsWidth As Short
+        gscShowHidden = -1          ' the width MMGetUserDefinedWidth gives a hidden column
+    End Enum
 
 End Class

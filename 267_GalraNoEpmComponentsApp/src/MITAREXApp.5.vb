@@ -939,6 +939,60 @@ Public Enum EnterprisePreferenceKeyID
 	SpecialtySpecificCopays = 13901
 	APP_USE_GRID_INSURANCE_TYPE = 13902
 	PricingRegionLocationAlert = 13903
+	' General reports (082 Sql.General): the task subgrouping and user-defined demographic labels
+	' under their names there; the others have no key above, so they take 82001 up (only unique).
+	TaskSubgrouping1 = mmEntTaskSubgrouping1
+	TaskSubgrouping2 = mmEntTaskSubgrouping2
+	enTaskSubgrouping1 = mmEntTaskSubgrouping1
+	enTaskSubgrouping2 = mmEntTaskSubgrouping2
+	UserDefinedDemographics1 = mmEntDefinedDemo1Caption
+	UserDefinedDemographics2 = mmEntDefinedDemo2Caption
+	UserDefinedDemographics3 = mmEntDefinedDemo3Caption
+	UserDefinedDemographics4 = mmEntDefinedDemo4Caption
+	UserDefinedDemographics5 = mmEntDefinedDemo5Caption
+	UserDefinedDemographics6 = mmEntDefinedDemo6Caption
+	UserDefinedDemographics7 = mmEntDefinedDemo7Caption
+	UserDefinedDemographics8 = mmEntDefinedDemo8Caption
+	UserDefinedDemographics9 = mmEntDefinedDemo9Caption
+	UserDefinedDemographics10 = mmEntDefinedDemo10Caption
+	UserDefinedDemographics11 = mmEntDefinedDemo11Caption
+	UserDefinedDemographics12 = mmEntDefinedDemo12Caption
+	UserDefinedDemographics13 = mmEntDefinedDemo13Caption
+	UserDefinedDemographics14 = mmEntDefinedDemo14Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_1_LABEL = mmEntDefinedDemo1Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_2_LABEL = mmEntDefinedDemo2Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_3_LABEL = mmEntDefinedDemo3Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_4_LABEL = mmEntDefinedDemo4Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_5_LABEL = mmEntDefinedDemo5Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_6_LABEL = mmEntDefinedDemo6Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_7_LABEL = mmEntDefinedDemo7Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_8_LABEL = mmEntDefinedDemo8Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_9_LABEL = mmEntDefinedDemo9Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_10_LABEL = mmEntDefinedDemo10Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_11_LABEL = mmEntDefinedDemo11Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_12_LABEL = mmEntDefinedDemo12Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_13_LABEL = mmEntDefinedDemo13Caption
+	EPK_UD_DEMOGRAPHIC_FIELD_14_LABEL = mmEntDefinedDemo14Caption
+	PatientInfoEntryUserDef1 = mmEntDefinedDemo1Caption
+	PatientInfoEntryUserDef2 = mmEntDefinedDemo2Caption
+	PatientInfoEntryUserDef3 = mmEntDefinedDemo3Caption
+	PatientInfoEntryUserDef4 = mmEntDefinedDemo4Caption
+	PatientInfoEntryUserDef11 = mmEntDefinedDemo11Caption
+	PatientInfoEntryUserDef12 = mmEntDefinedDemo12Caption
+	PatientInfoEntryUserDef13 = mmEntDefinedDemo13Caption
+	PatientInfoEntryUserDef14 = mmEntDefinedDemo14Caption
+	MiCustomCategory2 = 82001
+	MiCustomCategory3 = 82002
+	MiCustomCategory4 = 82003
+	MiCustomCategory5 = 82004
+	MiCustomCategory6 = 82005
+	MiCustomCategory7 = 82006
+	CLIENT_DEFINED_CAPITATION_SUBGROUPING_DESC_1 = 82007
+	CLIENT_DEFINED_CAPITATION_SUBGROUPING_DESC_2 = 82008
+	EPHomelessDWLabel = 82009
+	BackLoadPayerEPM = 82010
+	EnterprisePreference_RegionalDefaults_State = 82011
+	EnterprisePreference_Reports_UseTempTables = 82012
 End Enum
 
 ''' <summary>

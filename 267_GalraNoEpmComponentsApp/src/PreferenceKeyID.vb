@@ -1664,4 +1664,48 @@ Public Enum PreferenceKeyID As Integer
     ' A practice preference the EHR patient banner (009) reads for the EPM system alerts; no source gives
     ' its number, so it takes a new one that no member above uses.
     PF_CHK_RESOURCE_SCHEDULING = 900001
+    ' General reports (082 Sql.General): the patient provider labels and the contact preference
+    ' under their names above; the others have no key above, so they take 82101 up (only unique).
+    PatProviderLabel1 = mmPatProv1
+    PatProviderLabel2 = mmPatProv2
+    PatProviderLabel3 = mmPatProv3
+    PatProviderLabel4 = mmPatProv4
+    PatProviderLabel5 = mmPatProv5
+    PatProviderLabel6 = mmPatProv6
+    PatProviderLabel7 = mmPatProv7
+    PatProviderLabel8 = mmPatProv8
+    PatProviderLabel9 = mmPatProv9
+    PatProviderLabel10 = mmPatProv10
+    PatProviderLabel11 = mmPatProv11
+    PatProviderLabel12 = mmPatProv12
+    ShowContactPreference = mmGeneralDispContactPref
+    gciPostUnpostedBatches = 82101
+    ShowPatientsPracticeAreaName = 82102
+    ShowPatientProfileRequestPref = 82103
+    Rental_Enhancements = 82104
+    MedRecNbrFormat = 82105
+    MedMgrAcctCaption = 82106
+    Interfaces_ScanningFilePickupDirectory = 82107
+    RevStmtExportNoticeDaysPrior = 82108
+    Pvt_PopulateSSNWithDefaultValue = 82109
+    Pvt_ByPassDefaultSSN = 82110
+    PracPref_PatBal_UsrDefinedDtFltr = 82111
+    PracPref_PatBal_UserDefinedFinClassFltr = 82112
+    PracPref_PatBal_ShowEnbldDisbled = 82113
+    PracPref_PatBal_ServiceDtFltr = 82114
+    PracPref_PatBal_PostDtFltr = 82115
+    PracPref_PatBal_DischDtFltr = 82116
+    PracPref_PatBal_BillingDtFltr = 82117
+    PracPref_PatBal_AdmnDtFltr = 82118
+    PatDemoVerification = 82119
+    PPCreateChartFormat1 = 82120
+    PPCreateChartFormat2 = 82121
+    PPCreateChartFormat3 = 82122
+    PPCreateChartFormat4 = 82123
+    PPCreateChartFormat5 = 82124
+    PPCreateChartFormat6 = 82125
+    PPCreateChartFormat7 = 82126
+    PPCreateChartFormat8 = 82127
+    HINS_By_SSN = 82128
+    HINS_By_LastName_DOB = 82129
 End Enum
