@@ -253,7 +253,7 @@ Public Partial Class MITAREXListBox
 	Private LEDGER_DESC_COL As String = "__ledger_desc"
 	Private LEDGER_ASC_COL As String = "__ledger_asc"
 
-	Private m_oListItems As NGEPMListItems
+	Private m_oListItems As New NGEPMListItems(Me)
 
 	Private miListIndexReset As Integer
 	Private malReIndex As ArrayList

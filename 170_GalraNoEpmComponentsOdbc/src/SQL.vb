@@ -547,6 +547,9 @@ Public Enum TransTypeFormat
     eTT_DateTime = MMFormatDateTime
     eTT_CityStateZip = mmFormatStateCityZip
     eTT_TimeDate = 8445
+    ' The CMN dialog (205) adds it to the patient and insured name columns; no member above stands
+    ' for it. A new value: only its uniqueness matters (FormatCol keeps a Short).
+    TrimCharsLeft = 20501
 End Enum
 
 'Sets the type of signature format that is to be used.

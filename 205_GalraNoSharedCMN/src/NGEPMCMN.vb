@@ -1482,7 +1482,7 @@ UI_ErrorHandler:
 
         Dim providerLookupForm As New ProviderLookupForm(Common.modCommon.gcMisc, Common.modCommon.gcODBC, Common.modCommon.gcPlayBook)
 
-        providerLookupForm.Mode = ProviderLookupMode.ProviderLookup
+        providerLookupForm.Mode = ProviderLookupMode.Referring
         providerLookupForm.Go(False)
 
 
@@ -1681,7 +1681,7 @@ UI_ErrorHandler:
             If Me.msLocationId <> Nothing Then
                 ' Without this operation right at the encounter's location, the whole dialog
                 ' becomes read-only. The location id is kept only for this check.
-                If Not Common.modCommon.gcSecurity.CheckOperation(Epm.Components.Security.PermPosOperation.DOB, Me.msLocationId) Then
+                If Not Common.modCommon.gcSecurity.CheckOperation(Epm.Components.Security.PermPosOperation.ngUpdatePatientEncounter, Me.msLocationId) Then
                     Call Common.modCommon.gcMisc.SetReadOnlyForm(Me)
                 End If
             End If

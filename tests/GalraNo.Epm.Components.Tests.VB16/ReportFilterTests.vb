@@ -50,10 +50,9 @@ Public Class ReportFilterTests
     End Sub
 
     ' Report-server run (batch login, silent, no dialog): Go loads the report's columns, totals and
-    ' filter tables into the form, then stops at the tab control's Windows call; in silent mode
-    ' the failure comes back to the caller instead of a message box.
+    ' filter tables into the form without raising.
     <Fact>
-    Public Sub SilentRunStopsAtTheTabControlAndRaises()
+    Public Sub SilentRunLoadsTheReportWithoutRaising()
         Dim oMisc As New GalraNo.Epm.Components.Misc.MITAREXMisc()
         oMisc.SilentMode = True
         Dim oSecurity As New GalraNo.Epm.Components.Security.MITAREXSecurity()
@@ -69,12 +68,12 @@ Public Class ReportFilterTests
         oFilter.ReportFilterFields(acFlds)
         oFilter.DisplayFilter = False
         oFilter.ReportCallBack = True
-        Dim ex = Assert.Throws(Of Exception)(Sub() UiDriver.Run(Function()
-                                                                    oFilter.Go()
-                                                                    Return True
-                                                                End Function,
-                                                                Sub(form) form.Close()))
-        Assert.IsType(Of NullReferenceException)(ex.InnerException)
+        Dim ex = Record.Exception(Sub() UiDriver.Run(Function()
+                                                         oFilter.Go()
+                                                         Return True
+                                                     End Function,
+                                                     Sub(form) form.Close()))
+        Assert.Null(ex)
         ' The flags Go hands the form before its load are in place; nothing was taken as run.
         Assert.True(oFilter.ReportCallBack)
         Assert.Null(oFilter.ReportFiltersUsed)

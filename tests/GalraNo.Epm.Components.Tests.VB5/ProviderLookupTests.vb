@@ -63,11 +63,11 @@ Public Class ProviderLookupTests
     End Sub
 
     ' A search by name passes the checks and reaches the search's database call (DBTransMulti of the
-    ' unopened database object ends in its late-bound "object variable not set").
+    ' unopened database object reports its lost connection).
     <Fact>
     Public Sub SearchByNameReachesTheDatabaseCall()
         Dim shown = Find("Smith", "")
-        Assert.Contains(shown, Function(s) s.Contains("Object variable or With block variable not set") AndAlso s.Contains("ProviderLookupForm.SearchExit"))
+        Assert.Contains(shown, Function(s) s.Contains("Database connection has been interrupted"))
         Assert.DoesNotContain(shown, Function(s) s.Contains("search criteria") OrElse s.Contains("invalid NPI"))
     End Sub
 
