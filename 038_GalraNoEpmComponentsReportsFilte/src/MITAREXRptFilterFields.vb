@@ -163,5 +163,29 @@ Public Class MITAREXRptFilterFields
     Public Enum FilterSQLTypes As Byte
         FILTER_SQL_NONE = 1         ' mmReportStandardSQL, as every report sets it
     End Enum
+    ' Another version's names (243 Sql.Financial) for filter codes: the numbers the other financial
+    ' report setups set on the same filters, or the 134 ReportFilterFields code of the kind named.
+    Public Const DT_DATETIME As Short = 1
+    Public Const DT_STRING As Short = 2
+    ' 134 ReportFilterFields.mmUnpostedTransFilter, mmTabFilter and mmInProgressFilter.
+    Public Const DT_INCLUDE_UNPOSTED As Short = 5
+    Public Const DT_TEMP_TABLE As Short = 21
+    Public Const DT_REPORT_FILTER As Short = 45
+    Public Const DT_POSTING_DATE As Byte = 1
+
+    Public Enum FilterDateTypes
+        Standard_Date = 1
+    End Enum
+
+    Public Enum eDITList
+        Charge_Status = 3
+        Standard_select = 3
+    End Enum
+
+    ' SQLStatement of the charge filters of the managed care report (modMngCare): its one insert
+    ' from charges (step 2).
+    Public Enum eSQLStatement
+        Both = 2
+    End Enum
 
 End Class

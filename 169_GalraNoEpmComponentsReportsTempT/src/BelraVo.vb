@@ -94,10 +94,31 @@ Public Class BelraVo
     PAYER_SUB_GROUPING_2_FILTER = 63    ' mmPayerSubGrouping2TempTbl
     STRING_CHARACTER = 1                ' mmCustomTempTbl: the report-rows table
     STRING_ASSOCIATION = 253            ' unique
+    CreateInsert = 1                    ' 243 Sql.Financial: the report-rows table
   End Enum
   Public Enum gclsTempTblTypeEnum As Byte
     gcTempTblStandard = 1               ' mmCustomTempTbl: the report-rows table
     gcTempPracAccntGrpData = 254        ' unique
   End Enum
+  ' Another version's names (243 Sql.Financial) for TempTblType: the 134 ReportTempTbls code of each
+  ' kind of table (TT_RHD the reason codes, TT_BATCH_CLOSED_BY the users, TT_TEMP the report's rows).
+  Public Const TT_TEMP As Byte = 1
+  Public Const TT_RENDERING_PROVIDER As Byte = 2
+  Public Const TT_PRACTICE As Byte = 6
+  Public Const TT_FINANCIAL_CLASS As Byte = 7
+  Public Const TT_PATIENT_TYPE As Byte = 8
+  Public Const TT_LOCATION As Byte = 12
+  Public Const TT_ADJ_CODE As Byte = 15
+  Public Const TT_PAY_CODE As Byte = 16
+  Public Const TT_REFUND_CODE As Byte = 17
+  Public Const TT_REFERRING_PROVIDER As Byte = 18
+  Public Const TT_BATCH_CLOSED_BY As Byte = 26
+  Public Const TT_LOCATION_SUBGROUPING1 As Byte = 41
+  Public Const TT_LOCATION_SUBGROUPING2 As Byte = 42
+  Public Const TT_RHD As Byte = 45
+  Public Const TT_MARKETING_PLAN As Byte = 67
+  Public Const TT_REASON_CODE_SUBGROUPING1 As Byte = 74
+  Public Const TT_REASON_CODE_SUBGROUPING2 As Byte = 75
+
 
 End Class

@@ -45,6 +45,11 @@ Public Enum DBMSList
     odbcORACLE = ngOracle
     DBMS_ORACLE = ngOracle
     cePervasive = 82201
+  ' Another version's names (243 Sql.Financial); os400 takes the Oracle SQL there.
+  SQL_Server = ngSqlServer
+  DBMS_MSSQL = ngSqlServer
+  ORACLE11G = ngOracle
+  os400 = ngOracle
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.

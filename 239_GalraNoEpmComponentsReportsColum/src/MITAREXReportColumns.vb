@@ -785,5 +785,46 @@
     Public Enum gclsWidth As Short
         gscShowHidden = -1          ' the width MMGetUserDefinedWidth gives a hidden column
     End Enum
+    ' Another version's names (243 Sql.Financial) for column codes: the numbers the other financial
+    ' report setups set on the same columns (FilterType, ColumnAlign, totals, aliases).
+    Public Const DT_STRING_FILTER As Byte = 1
+    Public Const DT_DATE_FILTER As Byte = 2
+    Public Const DT_NUMBER_FILTER As Byte = 3
+    Public Const DT_MONEY_FILTER As Byte = 5
+    Public Const DT_STATISTIC_ONLY As Byte = 6
+    Public Const DT_DATETIME_FILTER As Byte = 9
+    Public Const AL_RIGHT As Byte = 2
+
+    Public Enum eFilterTypes
+        List = 1
+        Dates = 2
+        Numbers = 5
+        NoFiltering = 6
+        UserData = 1
+    End Enum
+
+    Public Enum eReportTotalTypes
+        eSum = 1
+    End Enum
+
+    Public Enum eColumnAlign
+        eRight = 2
+    End Enum
+
+    ' ColumnAlias; the three with no number elsewhere are new and only need to be unique.
+    Public Enum eColumnAlias As Short
+        begin_date_of_service = 114
+        cap_charge_amt = 24556
+        charge_amt = 125
+        cpt4_code_id = 116
+        ffs_charge_amt = 24557
+        ffs_rcts_exp = 24558
+        fin_class_desc = 153
+        payer_name = 263
+        provider_subgrp1_desc = 77
+        provider_subgrp2_desc = 78
+        rendering = 156
+        source_id = 207
+    End Enum
 
 End Class

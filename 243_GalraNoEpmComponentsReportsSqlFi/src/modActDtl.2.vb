@@ -231,7 +231,7 @@ Partial Module modActDtl
         '****************************************************************************
         '*
         '* 1. Create the activity detail temp table
-        sSQL = gcODBC.CreateTempTableConversion(msFinTmpTbl)
+        sSQL = gcODBC.CreateTempTableConversion(msFinTmpTbl, Nothing)
         ' Every INSERT and UPDATE below names its columns, so their order here is free. Any column
         ' that a step, the final column list or the sort order names must be declared here, or
         ' that step fails. Date fields such as date_of_birth, begin_date_of_service and

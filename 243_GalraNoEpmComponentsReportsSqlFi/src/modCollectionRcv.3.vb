@@ -24,7 +24,7 @@ Partial Module modCollectionRcv
 
 		' The slot at iFilterCount must already exist in gacFilterFields; this routine fills an
 		' existing entry and adds none.
-		Dim oFilterFields As MITAREXRptFilterFields = gacFilterFields.Item(iFilterCount)
+		Dim oFilterFields As MITAREXRptFilterFields = gacFilterFields(iFilterCount)
 
 		With oFilterFields
 			.DataType = iDataType
