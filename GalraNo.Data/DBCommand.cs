@@ -11,7 +11,7 @@ namespace GalraNo.Data
     /// A command of a DatabaseClient or DBDriver. Parameters are named; on an ODBC connection the
     /// @name markers of the text (or the order the parameters were added in) give their positions.
     /// </summary>
-    public class DBCommand : IDisposable
+    public class DBCommand : IDisposable, IDbCommand
     {
         /// <summary>Column types that parameters are declared with.</summary>
         public enum DbDataTypes
@@ -129,6 +129,34 @@ namespace GalraNo.Data
             IDbDataParameter p = CreateParameter(name, type);
             p.Size = size;
             return p;
+        }
+
+        // The rest of IDbCommand, for callers that hold the command as one.
+        int IDbCommand.CommandTimeout
+        {
+            get { return m_Command.CommandTimeout; }
+            set { m_Command.CommandTimeout = value; }
+        }
+
+        UpdateRowSource IDbCommand.UpdatedRowSource
+        {
+            get { return m_Command.UpdatedRowSource; }
+            set { m_Command.UpdatedRowSource = value; }
+        }
+
+        void IDbCommand.Cancel()
+        {
+            m_Command.Cancel();
+        }
+
+        void IDbCommand.Prepare()
+        {
+            m_Command.Prepare();
+        }
+
+        IDbDataParameter IDbCommand.CreateParameter()
+        {
+            return m_Command.CreateParameter();
         }
 
         public int ExecuteNonQuery()

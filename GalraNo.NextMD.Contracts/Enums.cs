@@ -109,7 +109,21 @@ namespace GalraNo.GaldaRel.Contracts
         DailyAfterFixedTime,
         // The units under the names the server-side processors give them.
         PollingMinutes = Minutes,
-        PollingDays = Days
+        PollingDays = Days,
+        // The units under the names the portal plug-ins (140) give them.
+        SECONDS = Seconds,
+        Minutely = Minutes,
+        Hour = Hours,
+        Hourly = Hours,
+        Daily = Days,
+        // Named spans of the portal plug-ins (140) that no source gives a value: new values, only
+        // uniqueness matters; the scheduler reads any of them as Hours.
+        FifteenMinutes = 100,
+        Minute30,
+        Minutes_30,
+        Every3Hours,
+        EveryOtherDay,
+        Weekly
     }
 
     /// <summary>Where a queue processor may run.</summary>

@@ -24,6 +24,9 @@ namespace GalraNo.NextMD.Core
         /// </summary>
         /// <param name="appendFinalDirSep">If true, a directory separator will be added to the end of the returned path </param>
         /// <returns>The executable's folder.</returns>
+        /// <summary>The id that the system (service) account saves under.</summary>
+        public const string SystemAccountGuid = "00000000-0000-0000-0000-000000000000";
+
         public static String GetExecutableFolder(bool appendFinalDirSep)
         {
             String tmpPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar);

@@ -70,6 +70,7 @@ namespace GalraNo.NextMD.Data
         {
             m_IsServerDB = isServerDB;
             m_LogTargetName = logTargetName ?? string.Empty;
+            IsProductionDB = dsn.IsProductionDatabase;
         }
 
         /// <summary>A connection under the given process instance; enableLogging names the
@@ -81,7 +82,11 @@ namespace GalraNo.NextMD.Data
         {
             m_IsServerDB = isServerDB;
             m_LogTargetName = enableLogging ? instance.Name : string.Empty;
+            IsProductionDB = dsn.IsProductionDatabase;
         }
+
+        /// <summary>True where the data source is marked as the site's production database.</summary>
+        public bool IsProductionDB { get; private set; }
 
         /// <summary>True for the portal server's own database.</summary>
         public bool IsNextMDServerDB
@@ -123,10 +128,23 @@ namespace GalraNo.NextMD.Data
             }
         }
 
+        /// <summary>The connection's database details (its schema Version) under the name the heartbeat reads them by.</summary>
+        public ClientDatabaseConnection DatabaseAttributes
+        {
+            get { return this; }
+        }
+
         public bool DoesTableExist(string tableName)
         {
             return ExecuteScalar("SELECT COUNT(*) FROM information_schema.tables WHERE LOWER(table_name) = LOWER(@table_name)",
                 new SmartParam("@table_name", tableName)) > 0;
+        }
+
+        /// <summary>True where a function or procedure of that name is in the database.</summary>
+        public bool DoesFunctionExist(string functionName)
+        {
+            return ExecuteScalar("SELECT COUNT(*) FROM information_schema.routines WHERE LOWER(routine_name) = LOWER(@routine_name)",
+                new SmartParam("@routine_name", functionName)) > 0;
         }
 
         public bool DoesColumnExist(string tableName, string columnName)

@@ -121,6 +121,16 @@ namespace GalraNo.NextMD
         public ConfigurationOptionCollection()
         { }
 
+        /// <summary>Every stored option.</summary>
+        public ConfigurationOptionCollection(ClientDatabaseConnection cdb)
+        {
+            using (DBCommand cmd = cdb.CreateDBCommand(
+                "SELECT app_name, instance_name, key_name, option_value FROM configuration_options ORDER BY app_name, instance_name, key_name"))
+            {
+                LoadFromDatabase(cdb, cmd);
+            }
+        }
+
         public ConfigurationOptionCollection(ClientDatabaseConnection cdb, string appName, string instanceName)
         {
             using (DBCommand cmd = cdb.CreateDBCommand(

@@ -19,6 +19,14 @@ namespace GalraNo.GaldaRel.Contracts
         string Id { get; set; }
 
         string Type { get; set; }
+
+        string NxPracticeId { get; set; }
+
+        GaldaRelSiteInfo Site { get; set; }
+
+        string ErrorMessage { get; set; }
+
+        int SendAttempts { get; set; }
     }
 
     /// <summary>A file carried by a queued message; its buffer may be GZip-compressed.</summary>

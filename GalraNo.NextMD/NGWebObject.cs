@@ -239,6 +239,10 @@ namespace GalraNo.GaldaRel
             return new GalraNo.GaldaRel.Core.ValidationErrorsCollection();
         }
 
+        /// <summary>Releases what the object holds; the base holds nothing (a document drops its content).</summary>
+        public virtual void Dispose()
+        { }
+
         /// <summary>Sends the object on to the portal; objects that have nothing to send answer true.</summary>
         public virtual bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {

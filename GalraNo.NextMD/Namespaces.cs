@@ -27,7 +27,6 @@ namespace GalraNo.GaldaRel.Utilities { internal static class NamespaceMarker { }
 namespace GalraNo.GaldaRel.Versioning { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Attributes { internal static class NamespaceMarker { } }
-namespace GalraNo.NextMD.Practice { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Engines { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Documents { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.PHR { internal static class NamespaceMarker { } }

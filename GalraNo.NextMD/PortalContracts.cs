@@ -503,6 +503,10 @@ namespace GalraNo.GaldaRel.Contracts
         public string NxPracticeId { get; set; }
         public string EventId { get; set; }
         public string TemplateId { get; set; }
+
+        /// <summary>The delete flag under its column's name.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public string delete_ind { get { return DeleteInd; } set { DeleteInd = value; } }
     }
 
     public enum CertificatePurpose { None }
@@ -587,6 +591,21 @@ namespace GalraNo.GaldaRel.Contracts
     [Serializable]
     public class PHRRequest : NGWebRowObject
     {
+        /// <summary>How far a request came. No source gives values: only uniqueness matters.</summary>
+        public enum RequestStatus
+        {
+            requestPending = 0,
+            requestComplete,
+            requestFailed,
+            Completed,
+            CompletedWithNoChanges,
+            ContentReceived,
+            Error,
+            Failed,
+            NamesMismatch,
+            SentFail
+        }
+
         public PHRRequest() { }
         public PHRRequest(string nxPracticeId, string personId, string proxyId)
         {
@@ -598,6 +617,50 @@ namespace GalraNo.GaldaRel.Contracts
         public string NxPracticeId { get; set; }
         public string PersonId { get; set; }
         public string ProxyId { get; set; }
+
+        /// <summary>The person under the name the PHR processors give it.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public string PersonID { get { return PersonId; } set { PersonId = value; } }
+
+        public RequestStatus Status { get; set; }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM phr_request WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO phr_request (row_id, nx_practice_id, person_id, proxy_id, status, last_error_message, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @nx_practice_id, @person_id, @proxy_id, @status, @last_error_message, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE phr_request SET status = @status, last_error_message = @last_error_message, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLInsertValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLInsertValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId));
+            parms.Add(new SmartParam("@person_id", PersonId));
+            parms.Add(new SmartParam("@proxy_id", ProxyId));
+            parms.Add(new SmartParam("@status", (int)Status));
+            parms.Add(new SmartParam("@last_error_message", LastErrorMessage ?? string.Empty));
+            return parms.ToArray();
+        }
+
+        protected override SmartParam[] SQLUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return SQLInsertValues(cdb, currentUser);
+        }
+
+        /// <summary>Sends the request's state to the portal (message PHR_REQUEST).</summary>
+        public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "PHR_REQUEST", NxPracticeId, currentUser);
+        }
     }
 
     public interface IRoutingRuleManager
@@ -771,6 +834,9 @@ namespace GalraNo.GaldaRel.Documents
     {
         public EMRImage() { }
         public EMRImage(IDataReader reader) : base(reader) { }
+
+        /// <summary>The image's file (column file_data).</summary>
+        public byte[] FileData { get; set; }
     }
 
     [Serializable]
@@ -816,6 +882,12 @@ namespace GalraNo.GaldaRel.Documents
     {
         public EMRImageCollection(ClientDatabaseConnection cdb, string patientId, string practiceId)
             : base(cdb, "nx_emr_image", patientId, practiceId) { }
+
+        /// <summary>The image of an id (a statement's image).</summary>
+        public EMRImageCollection(ClientDatabaseConnection cdb, string imageId)
+        {
+            LoadFromDatabase(cdb, "SELECT * FROM nx_emr_image WHERE row_id = @row_id", new SmartParam("@row_id", imageId));
+        }
     }
 
     public class PatientEMailCollection : EmrChartItemCollection<PatientEMail>
@@ -834,6 +906,12 @@ namespace GalraNo.GaldaRel.Documents
     {
         public PatientEncounterCollection(ClientDatabaseConnection cdb, string patientId, string practiceId)
             : base(cdb, "nx_patient_encounter", patientId, practiceId) { }
+
+        /// <summary>The encounter of an id.</summary>
+        public PatientEncounterCollection(ClientDatabaseConnection cdb, string encounterId)
+        {
+            LoadFromDatabase(cdb, "SELECT * FROM nx_patient_encounter WHERE row_id = @row_id", new SmartParam("@row_id", encounterId));
+        }
 
         public void SortByEncounterDate(System.ComponentModel.ListSortDirection direction)
         {
@@ -866,6 +944,8 @@ namespace GalraNo.GaldaRel.Practice
     {
         public PatientEncounter() { }
         public PatientEncounter(IDataReader reader) : base(reader) { }
+        public string RenderingProviderId { get; set; }
+        public string SupervisorProviderId { get; set; }
         public string PersonId { get; set; }
         public string PracticeId { get; set; }
         public DateTime EncounterDateTime { get; set; }

@@ -280,6 +280,17 @@ namespace GalraNo.GaldaRel.Messages
         /// <summary>The proxy a message is sent for (a PHR request by a patient's proxy); carried in the message's XML.</summary>
         public string ProxyId { get; set; }
 
+        /// <summary>The portal enterprise and system a message is for; carried in the message's XML.</summary>
+        public string NXEnterpriseGUID { get; set; }
+
+        public string NXSystemGUID { get; set; }
+
+        /// <summary>The portal patient a message is about; carried in the message's XML.</summary>
+        public string NXPatientGUID { get; set; }
+
+        /// <summary>Values a processor hands to the message's handler (slot 0: 1 for a production database).</summary>
+        public object[] MessageParams { get; set; } = new object[1];
+
         /// <summary>A message of the server's queue in this form, for the processors that take it so.</summary>
         public GaldaRelExportMessage(QueuedMessage src)
         {
@@ -292,6 +303,25 @@ namespace GalraNo.GaldaRel.Messages
             ErrorMessage = src.ErrorMessage ?? string.Empty;
             SendAttemptCount = src.ProcessAttempts;
             SiteInfo = new GaldaRelSiteInfo(src.Site);
+        }
+
+        /// <summary>The message in the form of the server's queue (the reverse of the constructor above).</summary>
+        public static explicit operator QueuedMessage(GaldaRelExportMessage src)
+        {
+            if (src == null)
+                return null;
+            return new QueuedMessage
+            {
+                Id = src.Id,
+                Name = src.Name,
+                Type = src.Type,
+                MessageTypeGUID = src.MessageTypeGUID,
+                NxPracticeId = src.NXPracticeGUID,
+                Message = src.Message,
+                ErrorMessage = src.ErrorMessage,
+                ProcessAttempts = src.SendAttemptCount,
+                Site = new GaldaRelSiteInfo(src.SiteInfo)
+            };
         }
 
         protected override string Direction
@@ -351,6 +381,13 @@ namespace GalraNo.GaldaRel.Messages
         }
 
         public string LastErrorMessage { get; protected set; }
+
+        /// <summary>How many export messages of a type wait to be sent.</summary>
+        public static int CountRecords(ClientDatabaseConnection cdb, string messageType)
+        {
+            return Convert.ToInt32(cdb.ExecuteScalar("SELECT COUNT(*) FROM portal_message WHERE direction = 'E' AND archive_ind = 'N' AND message_type = @message_type",
+                new SmartParam("@message_type", messageType)));
+        }
     }
 
     /// <summary>A message the portal server sends to a site.</summary>
@@ -367,6 +404,16 @@ namespace GalraNo.GaldaRel.Messages
         protected override string Direction
         {
             get { return "I"; }
+        }
+
+        /// <summary>
+        /// Checks the table that keeps (and archives) the imported messages; the schema files (db/) create
+        /// it, so a missing table is told in errMsg.
+        /// </summary>
+        public void InitializeTableInDB(ClientDatabaseConnection cdb, ref string errMsg)
+        {
+            if (!cdb.DoesTableExist("portal_message"))
+                errMsg = "Table portal_message is missing.";
         }
     }
 

@@ -49,7 +49,9 @@ namespace GalraNo.GaldaRel.Practice
 {
     public enum GaldaRelObjectNoteTypes
     {
-        Patient = 0
+        Patient = 0,
+        // A processor's report of a run (140); no source gives its value: only uniqueness matters.
+        ProcessingNote
     }
 
     /// <summary>A note on an object (a patient...), added on the server and sent to the site as ADD_NOTE.</summary>
@@ -64,6 +66,34 @@ namespace GalraNo.GaldaRel.Practice
         public string Text { get; set; }
 
         public GaldaRelObjectNoteTypes Type { get; set; }
+
+        /// <summary>The object the note is on.</summary>
+        public string ObjectId { get; set; }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_object_note WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_object_note (row_id, object_id, note_type, note_text, created_by, create_timestamp) " +
+                "VALUES (@Id, @object_id, @note_type, @note_text, @created_by, @create_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_object_note SET note_text = @note_text WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@object_id", ObjectId ?? string.Empty));
+            parms.Add(new SmartParam("@note_type", (int)Type));
+            parms.Add(new SmartParam("@note_text", Text ?? string.Empty));
+            return parms.ToArray();
+        }
 
         public bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser, NGWebObject practice)
         {
@@ -299,6 +329,38 @@ namespace GalraNo.GaldaRel.Appointments
 
         public string ProviderId { get; set; }
 
+        /// <summary>The notification templates (HTML, plain text, SMS) the reminder is sent with.</summary>
+        public string HtmlTextId { get; set; }
+
+        public string PlainTextId { get; set; }
+
+        public string SmsTextId { get; set; }
+
+        /// <summary>
+        /// Records that the appointment was sent (table appointment_export_audit); reminder marks the
+        /// reminder sent as well.
+        /// </summary>
+        public static void AuditAppointmentExport(ClientDatabaseConnection cdb, EPMAppointment appointment, bool reminder)
+        {
+            SmartParam[] parms =
+            {
+                new SmartParam("@appointment_id", appointment.AppointmentId), new SmartParam("@reminder_sent_ind", reminder ? "Y" : "N"),
+                new SmartParam("@export_timestamp", DateTime.Now)
+            };
+            if (cdb.ExecuteScalar("SELECT COUNT(*) FROM appointment_export_audit WHERE appointment_id = @appointment_id", parms[0]) > 0)
+                cdb.ExecuteNonQuery("UPDATE appointment_export_audit SET export_timestamp = @export_timestamp" +
+                    (reminder ? ", reminder_sent_ind = @reminder_sent_ind" : string.Empty) + " WHERE appointment_id = @appointment_id", parms);
+            else
+                cdb.ExecuteNonQuery("INSERT INTO appointment_export_audit (appointment_id, reminder_sent_ind, export_timestamp) VALUES (@appointment_id, @reminder_sent_ind, @export_timestamp)", parms);
+        }
+
+        /// <summary>Whether the appointment's reminder was recorded as sent.</summary>
+        public static void HasAppointmentBeenSent(ClientDatabaseConnection cdb, EPMAppointment appointment, out bool hasSent)
+        {
+            hasSent = cdb.ExecuteScalar("SELECT COUNT(*) FROM appointment_export_audit WHERE appointment_id = @appointment_id AND reminder_sent_ind = 'Y'",
+                new SmartParam("@appointment_id", appointment.AppointmentId)) > 0;
+        }
+
         /// <summary>Marks the appointment's reminder as sent.</summary>
         public void UpdateNotificationSentFlags(ClientDatabaseConnection cdb)
         {
@@ -336,6 +398,13 @@ namespace GalraNo.GaldaRel.Appointments
         public EPMAppointmentData(ISession session, IConfigurationProvider configProvider, ISessionProvider sessionState)
             : base(session, configProvider, sessionState)
         { }
+
+        /// <summary>The practices' appointment reminder settings (table practice_as).</summary>
+        public AppointmentReminderConfiguration[] GetAppointmentReminderPractices()
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+                return new NGWebArrayList<AppointmentReminderConfiguration>(cdb, "SELECT * FROM practice_as").ToArray();
+        }
 
         /// <summary>The appointment of that id at the practice; an exception where there is none.</summary>
         public EPMAppointment FetchAppointmentById(string appointmentId, string nxPracticeId)
@@ -423,6 +492,30 @@ namespace GalraNo.GaldaRel.Communications
         /// <summary>Whether the recipient has been told of the mail while it was unread.</summary>
         public bool UnreadNotificationSent { get; set; }
 
+        /// <summary>When the mail was sent; empty while it waits.</summary>
+        public DateTime? SentWhen { get; set; }
+
+        /// <summary>When a mail scheduled for later is to go; empty for one sent at once.</summary>
+        public DateTime? DeliveryDate { get; set; }
+
+        public GaldaRelCommAttachmentsCollection Attachments { get; set; }
+
+        /// <summary>
+        /// Sends a scheduled mail now: stamps its sending time, saves it into the recipient's box (with its
+        /// attachments) and records whose chart it is added to (column chart_type); an exception where it can't be saved.
+        /// </summary>
+        public void SendAndChart(ClientDatabaseConnection cdb, NGWebObject currentUser, GalraNo.GaldaRel.Practice.AddToChartType chart,
+            object encounter, object document, bool notifyPatient)
+        {
+            SentWhen = DateTime.Now;
+            Send(cdb, currentUser);
+            cdb.ExecuteNonQuery("UPDATE nx_communication SET sent_when = @sent_when, chart_type = @chart_type WHERE row_id = @row_id",
+                new SmartParam("@sent_when", SentWhen.Value), new SmartParam("@chart_type", (int)chart), new SmartParam("@row_id", Id));
+            if (Attachments != null)
+                foreach (GaldaRelCommAttachment attachment in Attachments)
+                    attachment.Send(cdb, this);
+        }
+
         /// <summary>A new mail to the same person and practice telling of this unread one.</summary>
         public GaldaRelCommunication ComposeUnreadNotification()
         {
@@ -487,6 +580,8 @@ namespace GalraNo.GaldaRel.Communications
                 case "BODY": Body = val; return true;
                 case "READ_IND": IsRead = val == "Y"; return true;
                 case "UNREAD_NOTIFICATION_SENT_IND": UnreadNotificationSent = val == "Y"; return true;
+                case "SENT_WHEN": SentWhen = string.IsNullOrEmpty(val) ? (DateTime?)null : Convert.ToDateTime(ExtractField(reader, index)); return true;
+                case "DELIVERY_DATE": DeliveryDate = string.IsNullOrEmpty(val) ? (DateTime?)null : Convert.ToDateTime(ExtractField(reader, index)); return true;
                 default: return base.SetValue(index, ref reader);
             }
         }

@@ -1,5 +1,7 @@
 using System;
 using System.Collections.Generic;
+using GalraNo.Data;
+using GalraNo.NextMD.Data;
 
 namespace GalraNo.GaldaRel.Guardian
 {
@@ -60,6 +62,13 @@ namespace GalraNo.GaldaRel.Guardian
     [Serializable]
     public class NGWebPersonAddressCollection : NGWebArrayList<NGWebPersonAddress>
     {
+        public NGWebPersonAddressCollection()
+        { }
+
+        /// <summary>The addresses of a person (table nx_person_address).</summary>
+        public NGWebPersonAddressCollection(ClientDatabaseConnection cdb, NGWebPerson person)
+            : base(cdb, "SELECT * FROM nx_person_address WHERE person_id = @person_id AND delete_ind = 'N'", new SmartParam("@person_id", person.Id))
+        { }
     }
 
     /// <summary>A phone number of a portal person.</summary>

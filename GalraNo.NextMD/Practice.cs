@@ -135,13 +135,27 @@ namespace GalraNo.GaldaRel.Practice
             NxSystemId = p.NxSystemId; HomeLinkUrl = p.HomeLinkUrl; FromEmail = p.FromEmail; EmailAlias = p.EmailAlias;
         }
 
+        /// <summary>The practice of an id; an exception where there is none.</summary>
+        public GaldaRelPractice(ClientDatabaseConnection cdb, string practiceId)
+            : this(cdb, null, practiceId)
+        { }
+
         public string EnterpriseId { get; set; }
 
         public string PracticeId { get; set; }
 
+        /// <summary>The practice's portal texts, sent with it where filled.</summary>
+        public GaldaRelPracticeWebTextCollection WebTexts { get; set; } = new GaldaRelPracticeWebTextCollection();
+
         public string NxEnterpriseId { get; set; }
 
         public string NxSystemId { get; set; }
+
+        /// <summary>Whether the practice is on the portal: it has its portal enterprise.</summary>
+        public bool GaldaRelEnabled
+        {
+            get { return !string.IsNullOrEmpty(NxEnterpriseId); }
+        }
 
         public string HomeLinkUrl { get; set; }
 
@@ -201,7 +215,12 @@ namespace GalraNo.GaldaRel.Practice
             }
         }
 
-        /// <summary>The practices not deleted (activeOnly), or all.</summary>
+        /// <summary>The practices of an enterprise.</summary>
+        public GaldaRelPracticesCollection(ClientDatabaseConnection cdb, GaldaRelEnterprise enterprise)
+            : this(cdb, "enterprise_id = @enterprise_id", new SmartParam("@enterprise_id", enterprise.EMRId ?? enterprise.Id))
+        { }
+
+                /// <summary>The practices not deleted (activeOnly), or all.</summary>
         public GaldaRelPracticesCollection(ClientDatabaseConnection cdb, bool activeOnly)
             : this(cdb, activeOnly ? "delete_ind = 'N' OR delete_ind IS NULL" : "1 = 1")
         { }
@@ -265,6 +284,9 @@ namespace GalraNo.GaldaRel.Practice
 
         /// <summary>When the site last connected (UpdateConnectionStats).</summary>
         public DateTime? LastPollTime { get; set; }
+
+        /// <summary>The portal system the enterprise belongs to (set from the site's system where empty).</summary>
+        public string NXSystemID { get; set; }
 
         /// <summary>Records whether the site's inactivity has been told.</summary>
         public void UpdateNotificationSentFlag(ClientDatabaseConnection cdb, bool sent)
@@ -336,6 +358,20 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelEnterpriseCollection()
         { }
 
+        /// <summary>The enterprise of a practice.</summary>
+        public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb, GaldaRelPractice practice)
+            : this(cdb, practice.EnterpriseId)
+        { }
+
+        /// <summary>Every enterprise of the client database.</summary>
+        public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb)
+        {
+            using (DBCommand cmd = cdb.CreateDBCommand("SELECT enterprise_id, enterprise_name FROM enterprise ORDER BY enterprise_id"))
+            {
+                LoadFromDatabase(cdb, cmd);
+            }
+        }
+
         public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb, string enterpriseId)
         {
             using (DBCommand cmd = cdb.CreateDBCommand(
@@ -372,6 +408,19 @@ namespace GalraNo.GaldaRel.Practice
             DBVersion = string.Empty;
             ClientVersion = string.Empty;
         }
+
+        /// <summary>A site known by its id, its database's version and its data source.</summary>
+        public GaldaRelSiteInfo(string siteId, string dbVersion, string dbName)
+            : this()
+        {
+            SiteId = siteId ?? string.Empty;
+            DBVersion = dbVersion ?? string.Empty;
+            DBName = dbName ?? string.Empty;
+            MachineName = System.Environment.MachineName;
+        }
+
+        /// <summary>The site's id (the heartbeat's site GUID); not copied with the rest.</summary>
+        public string SiteId { get; set; }
 
         public GaldaRelSiteInfo(GaldaRelSiteInfo src)
             : this()

@@ -327,6 +327,20 @@ namespace GalraNo.GaldaRel.Practice
                 SetValue(i, ref reader);
         }
 
+        /// <summary>The provider of an id (at the practice, where one is given); left empty where there is none.</summary>
+        public GaldaRelProvider(ClientDatabaseConnection cdb, string practiceId, string providerId)
+            : this()
+        {
+            NGWebArrayList<GaldaRelProvider> found = new NGWebArrayList<GaldaRelProvider>(cdb,
+                "SELECT * FROM nx_provider WHERE (row_id = @provider_id OR provider_id = @provider_id)" +
+                (string.IsNullOrEmpty(practiceId) ? string.Empty : " AND practice_id = @practice_id"),
+                new SmartParam("@provider_id", providerId), new SmartParam("@practice_id", practiceId ?? string.Empty));
+            if (found.Count == 0)
+                return;
+            GaldaRelProvider p = found[0];
+            Id = p.Id; Name = p.Name; PracticeID = p.PracticeID; ProviderID = p.ProviderID; LastName = p.LastName; FirstName = p.FirstName;
+        }
+
         public string PracticeID { get; set; }
 
         /// <summary>The provider's id in the EHR (provider_mstr).</summary>

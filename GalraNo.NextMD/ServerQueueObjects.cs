@@ -20,6 +20,55 @@ namespace GalraNo.GaldaRel.Appointments
         public EPMAppointmentCollection()
         { }
 
+        private const string Columns = "row_id, nx_practice_id, person_id, appt_date, description, status, nx_location_id, provider_id, modify_timestamp";
+
+        /// <summary>The appointments of the practices changed after a time (cancelled ones too where asked), oldest change first.</summary>
+        public EPMAppointmentCollection(ClientDatabaseConnection cdb, DateTime modifiedAfter, bool includeCanceled, string[] practiceIds)
+        {
+            foreach (string practiceId in practiceIds)
+                Load(cdb, "SELECT " + Columns + " FROM nx_appointment WHERE nx_practice_id = @nx_practice_id AND modify_timestamp > @modified_after" +
+                    (includeCanceled ? string.Empty : " AND cancel_ind = 'N'") + " ORDER BY modify_timestamp",
+                    new SmartParam("@nx_practice_id", practiceId), new SmartParam("@modified_after", modifiedAfter));
+        }
+
+        /// <summary>The practices' appointments from a time to the hours given after it, not cancelled, soonest first.</summary>
+        public EPMAppointmentCollection(ClientDatabaseConnection cdb, DateTime from, int hours, string[] practiceIds)
+        {
+            foreach (string practiceId in practiceIds)
+                Load(cdb, "SELECT " + Columns + " FROM nx_appointment WHERE nx_practice_id = @nx_practice_id AND cancel_ind = 'N' " +
+                    "AND appt_date >= @from AND appt_date <= @to ORDER BY appt_date",
+                    new SmartParam("@nx_practice_id", practiceId), new SmartParam("@from", from), new SmartParam("@to", from.AddHours(hours)));
+        }
+
+        /// <summary>The appointments a site's own procedure returns for a time (and its flag).</summary>
+        public EPMAppointmentCollection(ClientDatabaseConnection cdb, DateTime now, string procedureName, bool customFlag)
+        {
+            Load(cdb, "SELECT " + Columns + " FROM " + procedureName + "(@now, @custom_flag)",
+                new SmartParam("@now", now), new SmartParam("@custom_flag", customFlag ? 1 : 0));
+        }
+
+        private void Load(ClientDatabaseConnection cdb, string sql, params SmartParam[] parms)
+        {
+            using (IDataReader reader = cdb.Query(sql, CommandBehavior.Default, parms))
+            {
+                while (reader.Read())
+                {
+                    EPMAppointment appt = new EPMAppointment();
+                    appt.Id = appt.AppointmentId = reader.GetValue(0).ToString();
+                    appt.NxPracticeId = Convert.ToString(reader.GetValue(1));
+                    appt.PersonId = Convert.ToString(reader.GetValue(2));
+                    appt.AppointmentDate = reader.IsDBNull(3) ? (DateTime?)null : Convert.ToDateTime(reader.GetValue(3));
+                    appt.Description = Convert.ToString(reader.GetValue(4));
+                    appt.Status = Convert.ToString(reader.GetValue(5));
+                    appt.NXLocationId = Convert.ToString(reader.GetValue(6));
+                    appt.ProviderId = Convert.ToString(reader.GetValue(7));
+                    if (!reader.IsDBNull(8))
+                        appt.ModifyTimeStamp = Convert.ToDateTime(reader.GetValue(8));
+                    Add(appt);
+                }
+            }
+        }
+
         public EPMAppointmentCollection(ClientDatabaseConnection cdb, DateTime until)
         {
             using (IDataReader reader = cdb.Query("SELECT row_id, nx_practice_id, person_id, appt_date, description, status, nx_location_id, provider_id " +
@@ -53,6 +102,13 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelExtendedInfoProvidersBaseCollection()
         { }
 
+        /// <summary>The providers of a practice changed since a time, with their portal details.</summary>
+        public GaldaRelExtendedInfoProvidersBaseCollection(ClientDatabaseConnection cdb, string practiceId, DateTime changedSince)
+        {
+            AddRange(new NGWebArrayList<GaldaRelProviderExtendedInfo>(cdb, "SELECT * FROM nx_provider WHERE practice_id = @practice_id AND delete_ind = 'N' AND modify_timestamp > @changed_since",
+                new SmartParam("@practice_id", practiceId), new SmartParam("@changed_since", changedSince)));
+        }
+
         public GaldaRelExtendedInfoProvidersBaseCollection(ClientDatabaseConnection cdb, GaldaRelPracticesCollection practices, string providerId)
         {
             foreach (GaldaRelPractice practice in practices)
@@ -74,6 +130,14 @@ namespace GalraNo.GaldaRel.Communications
         public GaldaRelCommunicationsCollection(ClientDatabaseConnection cdb, string sql, params SmartParam[] parms)
             : base(cdb, sql, parms)
         { }
+
+        /// <summary>A practice's mails scheduled for later whose delivery time has come and that are not yet sent.</summary>
+        public static GaldaRelCommunicationsCollection GetScheduledItemsForExport(ClientDatabaseConnection cdb, string nxPracticeId)
+        {
+            return new GaldaRelCommunicationsCollection(cdb, "SELECT * FROM nx_communication WHERE nx_practice_id = @nx_practice_id " +
+                "AND sent_when IS NULL AND delivery_date IS NOT NULL AND delivery_date <= @now ORDER BY delivery_date",
+                new SmartParam("@nx_practice_id", nxPracticeId), new SmartParam("@now", DateTime.Now));
+        }
 
         /// <summary>The unread mails whose recipient has not yet been told of them.</summary>
         public static GaldaRelCommunicationsCollection GetUnreadItemsForNotification(ClientDatabaseConnection cdb)
@@ -115,6 +179,13 @@ namespace GalraNo.GaldaRel.Contracts
     [Serializable]
     public class AuditMessage : NGWebObject
     {
+        /// <summary>Checks the audit log table, which the schema files (db/) create; a missing table is told in error.</summary>
+        public void InitializeTableInDB(ClientDatabaseConnection cdb, ref string error)
+        {
+            if (!cdb.DoesTableExist("audit_message"))
+                error = "Table audit_message is missing.";
+        }
+
         public AuditMessage()
         {
             DocumentId = ProxyId = PersonId = ProviderId = LogTypeId = NxPracticeId = NoteValue = string.Empty;

@@ -192,7 +192,7 @@ namespace GalraNo.GaldaRel.Practice
 namespace GalraNo.GaldaRel.PHR
 {
     /// <summary>Personal health record documents a patient posts to the portal (table nx_phr_document).</summary>
-    public static class PHRDocument
+    public partial class PHRDocument : NGWebObject, IDisposable
     {
         /// <summary>Stores the posted record of a patient at a practice; false where the text is not XML.</summary>
         public static bool ParseAndSavePHRDocument(ClientDatabaseConnection cdb, string practiceId, string phrXml, string personId)

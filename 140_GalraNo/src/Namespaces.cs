@@ -18,8 +18,6 @@ namespace GalraNo.GaldaRel.Models { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Objects { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Patient { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Practice.IHS { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.Statements { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.Templates { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Web { internal static class NamespaceMarker { } }
 namespace GalraNo.Messaging.DataStructures { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.BusinessLogic { internal static class NamespaceMarker { } }
@@ -48,6 +46,4 @@ namespace GalraNo.NextMD.Webservice_Calls { internal static class NamespaceMarke
 namespace GalraNo.NextMD.Workflows { internal static class NamespaceMarker { } }
 namespace GalraNo.Serialization { internal static class NamespaceMarker { } }
 namespace GalraNo.iFX { internal static class NamespaceMarker { } }
-namespace GalraNo.iFX.AutoUpgrade { internal static class NamespaceMarker { } }
-namespace GalraNo.iFX.Core.HtmlParser { internal static class NamespaceMarker { } }
 namespace GalraNo.service.nextagent { internal static class NamespaceMarker { } }

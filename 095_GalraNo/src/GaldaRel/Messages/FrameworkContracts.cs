@@ -170,6 +170,8 @@ namespace GalraNo.GaldaRel.Contracts
     {
         MessageHandlerDictionary ParentHandlerList { get; set; }
 
+        iQueueProcessor ParentProcessor { get; set; }
+
         string LastErrorMsg { get; }
 
         string InformationMessage { get; }
@@ -177,6 +179,10 @@ namespace GalraNo.GaldaRel.Contracts
         bool YieldToNextMessage { get; }
 
         bool ProcessMessageClient();
+
+        bool ProcessMessageClientNoTransaction();
+
+        bool ChainedMessageCallback(ClientDatabaseConnection cdb, GalraNo.GaldaRel.Transport.GaldaRelTransportLayer transport);
 
         bool ProcessMessageServer();
 

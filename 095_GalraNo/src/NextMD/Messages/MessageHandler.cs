@@ -622,6 +622,12 @@ namespace GalraNo.NextMD.Messages
             return (iMessageProcessor)obj;
         }
 
+        /// <summary>A message on its own (not part of a bulk message).</summary>
+        public iMessageProcessor CreateObject<TQueueProcessConfig>(ref TQueueProcessConfig cfg, ref iNextMDMessage msg)
+        {
+            return CreateObject<TQueueProcessConfig>(ref cfg, ref msg, false);
+        }
+
         public iMessageProcessor CreateObject<TQueueProcessConfig>(ref TQueueProcessConfig cfg, ref iNextMDMessage msg, bool isPartOfBulkMessage)
         {
             PluginAssemblyInfo p = Plugins[msg.SiteInfo.ClientVersion];

@@ -50,6 +50,20 @@ namespace GalraNo.NextMD.Messages
         protected NGRosettaProxy m_RosettaAgents;
         protected ServiceUserAccount m_ServiceAccount;
 
+        /// <summary>
+        /// The site GUIDs the heartbeat's messages are tagged with (task tracker and portal). No source
+        /// gives their values: new ones, only uniqueness matters.
+        /// </summary>
+        protected const string BaseSiteGUIDTaskTracker = "5E1C2B7A-3F64-4C0E-9D21-7A8B6C4D2E10";
+
+        protected const string BaseSiteGUIDNextMD = "9B3F6D12-8C47-4A5E-B0D3-1F2E4A6C8B90";
+
+        /// <summary>The account the processor saves as (m_ServiceAccount).</summary>
+        protected ServiceUserAccount ServiceAccount
+        {
+            get { return m_ServiceAccount; }
+        }
+
         protected LogWriter m_LogWriter;
         protected string m_LogFileName;
         protected string m_LogName;

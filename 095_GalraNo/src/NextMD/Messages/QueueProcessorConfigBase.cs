@@ -1489,6 +1489,15 @@ namespace GalraNo.NextMD.Messages
             }
         }
 
+        /// <summary>The same user id for the processors that read it from their settings.</summary>
+        public string CurrentUserId
+        {
+            get
+            {
+                return m_ServiceUserAccount.Id;
+            }
+        }
+
         /// <summary>
         /// Name of the Data Source Entry used
         /// </summary>

@@ -9,6 +9,10 @@ namespace GalraNo.NextMD.Messages
     public abstract class QueueProcessorWithMessageHandlersBase<TConfigType> : GalraNo.GaldaRel.Messages.QueueProcessorWithMessageHandlersBase<TConfigType>
         where TConfigType : iQueueProcessorConfig
     {
+        public QueueProcessorWithMessageHandlersBase(OdbcDataSource dsn, iQueueProcessorConfig config, string[] messageManifestFiles)
+            : base(dsn, config, messageManifestFiles)
+        { }
+
         public QueueProcessorWithMessageHandlersBase(OdbcDataSource dsn, iQueueProcessorConfig config, string name,
             string[] messageManifestFiles, MessagePriority priority)
             : base(dsn, config, name, messageManifestFiles, priority)

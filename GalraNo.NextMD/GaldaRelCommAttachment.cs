@@ -1,0 +1,34 @@
+using System;
+using System.Data;
+using GalraNo.Data;
+using GalraNo.GaldaRel.Core;
+using GalraNo.NextMD.Data;
+
+namespace GalraNo.GaldaRel.Communications
+{
+    /// <summary>A file attached to a portal mail (table nx_comm_attachment).</summary>
+    [Serializable]
+    public class GaldaRelCommAttachment : NGWebRowObject
+    {
+        public GaldaRelCommAttachment()
+        { }
+
+        public GaldaRelCommAttachment(IDataReader reader)
+            : base(reader)
+        { }
+
+        public string CommunicationId { get; set; }
+
+        public string FileName { get; set; }
+
+        public DateTime? SentWhen { get; set; }
+
+        /// <summary>Marks the attachment sent with its mail.</summary>
+        public void Send(ClientDatabaseConnection cdb, GaldaRelCommunication communication)
+        {
+            SentWhen = communication.SentWhen;
+            cdb.ExecuteNonQuery("UPDATE nx_comm_attachment SET sent_when = @sent_when WHERE row_id = @row_id",
+                new SmartParam("@sent_when", (object)SentWhen ?? DBNull.Value), new SmartParam("@row_id", Id));
+        }
+    }
+}

@@ -1,0 +1,22 @@
+using System;
+using System.Data;
+using GalraNo.GaldaRel.Core;
+
+namespace GalraNo.GaldaRel.Practice
+{
+    /// <summary>A portal feature a practice has set (table brilelix_practice_web_settings): its name and whether it is on.</summary>
+    [Serializable]
+    public class GaldaRelPracticeWebSetting : NGWebRowObject
+    {
+        public GaldaRelPracticeWebSetting()
+        { }
+
+        public GaldaRelPracticeWebSetting(IDataReader reader)
+            : base(reader)
+        { }
+
+        public string PracticeId { get; set; }
+
+        public bool Enabled { get; set; }
+    }
+}
