@@ -42,12 +42,14 @@ End Module
 
 Namespace Global.GalraNo.Epm
     ' The productivity-filed report adds three of these together as one column format. No source
-    ' gives their values (the report's copy with literals sets 101 for the sum, which none of
-    ' them can be told apart in), so they take 10001-10003, outside every 170 TransTypeFormat code.
+    ' gives the parts, and the host reads the sum as one 170 TransTypeFormat code (the base
+    ' Mod 1000, the flags in the thousands), so their sum is what the report's copy with literals
+    ' (modScanFileProductivity) sets on the same columns: 101, mmFormatDateTimeDateTimeTZ. The
+    ' first carries it; nothing tells what the other two add, so they add nothing.
     Public Enum ColDataType As Short
-        eSQLDateLocal = 10001
-        eASCDateMMDDYYYY = 10002
-        eSQLIMG = 10003
+        eSQLDateLocal = Global.GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateTimeDateTimeTZ
+        eASCDateMMDDYYYY = 0
+        eSQLIMG = 0
     End Enum
 
     Public Enum TempTableType
@@ -97,14 +99,17 @@ Public Enum eFilterSQLStmt As Short
     ' SQLStatement is the index of the statement a filter is added to (010 frmRptDesigner.25);
     ' these filters use the aliases pii and d of gacTransTS(2), as the other reports' filters use 2.
     geSecondarySQL = 2
-    ' The document-side practice filter (d.practice_id). No source gives this statement's index,
-    ' and the d alias stands in more than one statement, so it takes 201, outside every statement
-    ' index the part's reports use (1-11).
-    ePreTbl = 201
+    ' The document-side practice filter (d.practice_id). No source gives this member's value. The
+    ' host indexes the report's statements with SQLStatement (010 frmRptDesigner.25
+    ' macTransRptTS(SQLStatement)) and puts the filter's temp table into that statement's FROM
+    ' (MMAddTableName), so it has to be a statement with the alias d other than 2, where the
+    ' pii.practice_id filter already puts the same PR table: statement 3, the update from document d.
+    ePreTbl = 3
 End Enum
 
-' The provider signature report's date filter type. No source gives its value, so it takes 202,
-' outside the 037 DateComboSelections codes the filter form reads from DateType (a Byte).
+' The provider signature report's date filter type. No source gives its value, and it is only
+' needed to be unique: the host matches DateType against the 037 DateComboSelections codes and
+' keeps the report's DefaultData where none matches. DateType is a Byte, so it takes 202.
 Public Enum eDateType As Byte
     giDT_Daily = 202
 End Enum
@@ -123,8 +128,9 @@ End Enum
 
 Namespace Global.GalraNo.Epm.Components.Reports.FilterFields
     ' The productivity-filed report's date filter type. No source gives AllDates' value (the
-    ' report's copy with literals sets 5, the current month, which the name does not mean), so it
-    ' takes 201, outside the 037 DateComboSelections codes the filter form reads from DateType.
+    ' report's copy with literals sets 5, the current month, which the name does not mean). It is
+    ' only needed to be unique: the host matches DateType against the 037 DateComboSelections
+    ' codes and keeps the report's DefaultData where none matches. DateType is a Byte, so 201.
     Public Enum DateFilterType As Byte
         AllDates = 201
     End Enum

@@ -4,7 +4,7 @@ Imports GalraNo.Epm.Components.BusinessModel
 ''' Module-wide Short values shared across this namespace; nothing here assigns them, so each
 ''' starts at 0.
 ''' </summary>
-Module MITAREXFileMaintRptsGlobals
+Partial Module MITAREXFileMaintRptsGlobals
 
 	Public gnDUASetupTransIndex As Short
 	Public gnDistWrkfl As Short	' Distribution Workflow

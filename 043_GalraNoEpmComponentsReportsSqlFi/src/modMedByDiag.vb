@@ -75,7 +75,7 @@ Module modMedByDiag
 
         ' Rows must be kept at commit so that what the two inserts wrote is still there when
         ' the later select runs.
-        sSql = gcODBC.CreateTempTableConversion(sTempTableName) & sb.ToString & gcODBC.CreateTempTableOnCommitPreserveRows()
+        sSql = gcODBC.CreateTempTableConversion(sTempTableName, Nothing) & sb.ToString & gcODBC.CreateTempTableOnCommitPreserveRows()
         gacTransTS(1).Sql = sSql
 
         ' Clearing the builder lets it be reused for the next statement.

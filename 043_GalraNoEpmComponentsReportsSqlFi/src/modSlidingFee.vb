@@ -76,7 +76,7 @@ Module modSlidingFee
         ' tran_code_desc, creator_name and signature_name are declared here but are not in the
         ' insert; steps 3 to 5 fill them. Effective and expiry dates are held as char(8), while
         ' the audit timestamps stay datetime.
-        sSql = gcODBC.CreateTempTableConversion(sFAName) & " (" & "sliding_fee_id uniqueidentifier, " & "description varchar(80), " & "eff_date char(8), " & "exp_date char(8), " & "reverify_days int, " & "tran_code_id uniqueidentifier, " & "tran_code_desc varchar(40), " & "alerts_reverify_ind char(1), " & "alerts_slidingfee_ind char(1), " & "delete_ind char(1), " & "create_timestamp datetime, " & "created_by char(20), " & "modify_timestamp datetime, " & "modified_by char(20), " & "detail_eff_date char(8), " & "detail_exp_date char(8), " & "detail_min_val_mode char(1), " & "family_size_nbr smallint, " & "percentage_nbr smallint, " & "detail_description varchar(80), " & "creator_name varchar(40), " & "signature_name varchar(40), " & "schedule_mode char(1), " & "use_cpt4_range_ind char(1)) " & gcODBC.CreateTempTableOnCommitPreserveRows()
+        sSql = gcODBC.CreateTempTableConversion(sFAName, Nothing) & " (" & "sliding_fee_id uniqueidentifier, " & "description varchar(80), " & "eff_date char(8), " & "exp_date char(8), " & "reverify_days int, " & "tran_code_id uniqueidentifier, " & "tran_code_desc varchar(40), " & "alerts_reverify_ind char(1), " & "alerts_slidingfee_ind char(1), " & "delete_ind char(1), " & "create_timestamp datetime, " & "created_by char(20), " & "modify_timestamp datetime, " & "modified_by char(20), " & "detail_eff_date char(8), " & "detail_exp_date char(8), " & "detail_min_val_mode char(1), " & "family_size_nbr smallint, " & "percentage_nbr smallint, " & "detail_description varchar(80), " & "creator_name varchar(40), " & "signature_name varchar(40), " & "schedule_mode char(1), " & "use_cpt4_range_ind char(1)) " & gcODBC.CreateTempTableOnCommitPreserveRows()
         gacTransTS(1).SQL = sSql
 
         'Insert into FAName
@@ -94,7 +94,7 @@ Module modSlidingFee
         ' The UPDATE ... FROM join only touches rows whose tran_code_id is found in
         ' tran_code_mstr; other rows keep a NULL tran_code_desc.
         sSql = "UPDATE " & sFAName & " SET tran_code_desc = t.description FROM tran_code_mstr t WHERE " & sFAName & ".tran_code_id = t.tran_code_id"
-        sSql = gcODBC.OracleUpdateStatementConversion(sSql)
+        sSql = gcODBC.OracleUpdateStatementConversion(sSql, "~")
         gacTransTS(3).SQL = sSql
 
         ' Builds "last, first mi" with each part NULL-safe. Last L, first F and mi M give "L, F
@@ -106,7 +106,7 @@ Module modSlidingFee
                    & gcODBC.GetDBConcat() & " ' ' " _
                    & gcODBC.GetDBConcat() & " isnull(um.mi,'') FROM user_mstr um WHERE " _
                    & sFAName & ".created_by = um.user_id"
-        sSql = gcODBC.OracleUpdateStatementConversion(sSql)
+        sSql = gcODBC.OracleUpdateStatementConversion(sSql, "~")
         gacTransTS(4).SQL = sSql
 
         ' Same name format as creator_name, keyed on modified_by.
@@ -116,7 +116,7 @@ Module modSlidingFee
                    & gcODBC.GetDBConcat() & " ' ' " _
                    & gcODBC.GetDBConcat() & " isnull(um.mi,'') FROM user_mstr um WHERE " _
                    & sFAName & ".modified_by = um.user_id"
-        sSql = gcODBC.OracleUpdateStatementConversion(sSql)
+        sSql = gcODBC.OracleUpdateStatementConversion(sSql, "~")
         gacTransTS(5).SQL = sSql
 
         'UPGRADE_NOTE: Object gacFilterFields may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'

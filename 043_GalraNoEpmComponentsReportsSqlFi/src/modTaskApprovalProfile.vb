@@ -45,7 +45,7 @@ Module modTaskApprovalProfile
         Next iCount
 
         'Step 1 - Create the temp table
-        sDropNPrepTriggerSQL = gcODBC.CreateTempTableConversion(sTempCriteriaTbl)
+        sDropNPrepTriggerSQL = gcODBC.CreateTempTableConversion(sTempCriteriaTbl, Nothing)
         ' Every column named in the INSERT and UPDATE steps and in the main select must exist
         ' in this list. Add new columns here first.
         sDropNPrepTriggerSQL &= " ("

@@ -51,7 +51,7 @@ Module modTaskWorkgroups
         Next iCount
 
         'Step #1 - Create the temp table
-        sDropNPrepTriggerSQL = gcODBC.CreateTempTableConversion(sTempCriteriaTbl)
+        sDropNPrepTriggerSQL = gcODBC.CreateTempTableConversion(sTempCriteriaTbl, Nothing)
         ' user_name is sized at 255 to hold the joined first, middle and last name.
         sDropNPrepTriggerSQL &= "(practice_id char(4) NULL, workgroup_id int NULL, workgroup_name varchar(32) NULL, workgroup_desc varchar(255) NULL, user_name VARCHAR(255) NULL," & _
         "note varchar(255) NULL, delete_ind char(1) NULL, create_timestamp datetime NULL, created_by int NULL, modify_timestamp datetime NULL, modified_by int NULL, creator varchar(50) NULL, signature varchar(50) NULL )" & gcODBC.CreateTempTableOnCommitPreserveRows()

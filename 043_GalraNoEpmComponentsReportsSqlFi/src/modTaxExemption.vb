@@ -41,7 +41,7 @@ Module modTaxExemption
         ReDim gacColumns(9)
 
         ' Every column starts with the short filter type; later blocks override it where needed.
-        For iCol = 1 To UBound(gacColumns)
+        For iCol = 1 To CShort(UBound(gacColumns))
             gacColumns(iCol) = New MITAREXReportColumns
             gacColumns(iCol).FilterType = kFFShort
         Next

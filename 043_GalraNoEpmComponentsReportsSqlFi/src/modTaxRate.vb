@@ -42,7 +42,7 @@ Module modTaxRate
         ReDim gacColumns(14)
 
         ' All columns start with the short filter type; the name and date columns override it.
-        For iCol = 1 To UBound(gacColumns)
+        For iCol = 1 To CShort(UBound(gacColumns))
             gacColumns(iCol) = New MITAREXReportColumns
             gacColumns(iCol).FilterType = kFFShort
         Next

@@ -44,7 +44,7 @@ Module modTaxonomy
         Erase gacColumns
         ReDim gacColumns(8)
 
-        For iCol = 1 To UBound(gacColumns)
+        For iCol = 1 To CShort(UBound(gacColumns))
             gacColumns(iCol) = New MITAREXReportColumns
             gacColumns(iCol).FilterType = kFFShort
         Next iCol

@@ -23,7 +23,7 @@ Module modTranCode
         Erase gacTempTbls
         ' One temp table, held in slot 1; slot 0 stays unused.
         ReDim gacTempTbls(1)
-        For i = 1 To UBound(gacTempTbls)
+        For i = 1 To CShort(UBound(gacTempTbls))
             gacTempTbls(i) = New BelraVo
         Next
 
@@ -44,7 +44,7 @@ Module modTranCode
         Erase gayFilterSQLType
         ReDim gayFilterSQLType(4)
 
-        For i = 1 To UBound(gacTransTS)
+        For i = 1 To CShort(UBound(gacTransTS))
             gacTransTS(i) = New MITAREXTransTSType
             gayFilterSQLType(i) = 1
         Next i
@@ -111,7 +111,7 @@ Module modTranCode
         Erase gacColumns
         ReDim gacColumns(12)
 
-        For iCol = 1 To UBound(gacColumns)
+        For iCol = 1 To CShort(UBound(gacColumns))
             gacColumns(iCol) = New MITAREXReportColumns
             gacColumns(iCol).FilterType = kFFShort
         Next iCol
@@ -121,7 +121,7 @@ Module modTranCode
             .ColumnWidth = 24
             .ColumnAlign = kColumnAlignLeft
             .FilterColumn = sTempTbl & ".delete_ind"
-            .FormatCol = kFormatYesNo
+            .FormatCol = CShort(kFormatYesNo)
             .ColumnAlias = 492
         End With
 
@@ -170,7 +170,7 @@ Module modTranCode
             .ColumnWidth = 24
             .ColumnAlign = kColumnAlignLeft
             .FilterColumn = "allow_sign_override_ind"
-            .FormatCol = kFormatYesNo
+            .FormatCol = CShort(kFormatYesNo)
             .ColumnAlias = 1648
         End With
 
@@ -179,7 +179,7 @@ Module modTranCode
             .ColumnWidth = 24
             .ColumnAlign = kColumnAlignLeft
             .FilterColumn = "bad_debt_only_ind"
-            .FormatCol = kFormatYesNo
+            .FormatCol = CShort(kFormatYesNo)
             .ColumnAlias = 2835
         End With
 
@@ -188,7 +188,7 @@ Module modTranCode
             .ColumnWidth = 24
             .ColumnAlign = kColumnAlignLeft
             .FilterColumn = "in_progress_ind"
-            .FormatCol = kFormatYesNo
+            .FormatCol = CShort(kFormatYesNo)
             .ColumnAlias = 2836
         End With
 
@@ -197,7 +197,7 @@ Module modTranCode
             .ColumnWidth = 24
             .ColumnAlign = kColumnAlignLeft
             .FilterColumn = "not_payment_entry_ind"
-            .FormatCol = kFormatYesNo
+            .FormatCol = CShort(kFormatYesNo)
             .ColumnAlias = 2837
         End With
 
@@ -206,7 +206,7 @@ Module modTranCode
             .ColumnWidth = 24
             .ColumnAlign = kColumnAlignLeft
             .FilterColumn = "contracted_payers_ind"
-            .FormatCol = kFormatYesNo
+            .FormatCol = CShort(kFormatYesNo)
             .ColumnAlias = 2838
         End With
 
@@ -215,7 +215,7 @@ Module modTranCode
             .ColumnWidth = 24
             .ColumnAlign = kColumnAlignLeft
             .FilterColumn = "non_contracted_payers_ind"
-            .FormatCol = kFormatYesNo
+            .FormatCol = CShort(kFormatYesNo)
             .ColumnAlias = 2839
         End With
 

@@ -1,4 +1,4 @@
-Module modReportMisc
+Public Module modReportMisc
 
     ''' <summary>
     ''' Fixed caption text; every read returns this same literal.

@@ -550,6 +550,13 @@ Public Enum TransTypeFormat
     ' The CMN dialog (205) adds it to the patient and insured name columns; no member above stands
     ' for it. A new value: only its uniqueness matters (FormatCol keeps a Short).
     TrimCharsLeft = 20501
+    ' Another version's names (043 Sql.FileMaintenance), as 043's reports that write numbers format the
+    ' same columns: Y/N indicators, char(8) dates, user names, timestamps.
+    FormatCheckIcon = mmFormatNotYBlank
+    offYesNoLogic = mmFormatNotYBlank
+    offShortDate = mmFormatDateChar8
+    FormatUserName = mmFormatFullName
+    FormatDateTimeSQL = mmFormatDateTimeMMDDYY
 End Enum
 
 'Sets the type of signature format that is to be used.

@@ -165,6 +165,7 @@
         FILTER_COLUMN_NUMBER = NUMERIC
         FILTER_COLUMN_TEXT = ALPHANUMERIC
         FILTER_COLUMN_DATETIME = TIMESTAMP
+        SimpleFilter = 6    ' 043 modLocation's set-up loop default, as its other reports set 6
     End Enum
 
     ''' <summary>
@@ -777,6 +778,8 @@
     End Enum
     Public Enum ColumnAlignTypes As Byte
         COLUMN_ALIGN_LEFT_HEADER_LEFT_TEXT = 0  ' mmReportAlignLeft
+        CenterJustified = 1                     ' mmReportAlignCenter (043)
+        RightJustified = 2                      ' mmReportAlignRight (043)
     End Enum
     Public Enum gclsColTypes As Byte
         gscColDate = 211            ' unique

@@ -1304,6 +1304,8 @@ Public Enum EnterprisePreferenceKeyID
 	' the UDS columns shown or hidden.
 	USE_SECURED_PRACTICES_FOR_FILTERS = mmEntPracticePayersInd
 	CONFIG_MULTIPLE_FACILITIES = mmEntDisplayUDSFields
+	' 043's statement parameter mappings: the self-pay financial class text.
+	FIN_CL_SELF = mmEntSelfPayDescription
 End Enum
 
 ''' <summary>

@@ -1906,4 +1906,46 @@ Public Enum PreferenceKeyID As Integer
     PUSERFIELD2 = 243015
     PUSERFIELD3 = 243016
     PUSERFIELD4 = 243017
+    ' 043's practice preferences (file maintenance reports). No source gives their keys; each takes a
+    ' new key (43001 up) that no preference row holds, so the reports take their own fallback captions.
+    ' The three names of a provider type all read that type's column header.
+    ProviderType1 = 43001
+    ProviderType2 = 43002
+    ProviderType3 = 43003
+    ProviderType4 = 43004
+    ProviderType5 = 43005
+    ProviderType6 = 43006
+    ProviderType7 = 43007
+    ProviderType8 = 43008
+    ProviderType9 = 43009
+    ProviderType10 = 43010
+    ProviderType11 = 43011
+    ProviderType12 = 43012
+    ProvType_Prov1_Ind = ProviderType1
+    ProvType_Prov2_Ind = ProviderType2
+    ProvType_Prov3_Ind = ProviderType3
+    ProvType_Prov4_Ind = ProviderType4
+    ProvType_Prov5_Ind = ProviderType5
+    ProvType_Prov6_Ind = ProviderType6
+    ProvType_Prov7_Ind = ProviderType7
+    ProvType_Prov8_Ind = ProviderType8
+    ProvType_Prov9_Ind = ProviderType9
+    ProvType_Prov10_Ind = ProviderType10
+    ProvType_Prov11_Ind = ProviderType11
+    ProvType_Prov12_Ind = ProviderType12
+    providerTypeProvider1H = ProviderType1
+    providerTypeProvider2H = ProviderType2
+    providerTypeProvider3H = ProviderType3
+    providerTypeProvider4H = ProviderType4
+    providerTypeProvider5H = ProviderType5
+    providerTypeProvider6H = ProviderType6
+    providerTypeProvider7H = ProviderType7
+    providerTypeProvider8H = ProviderType8
+    providerTypeProvider9H = ProviderType9
+    providerTypeProvider10H = ProviderType10
+    providerTypeProvider11H = ProviderType11
+    providerTypeProvider12H = ProviderType12
+    ALTERNATE_USER_DEFINED_1_36 = 43013
+    ALTERNATE_USER_DEFINED_2_37 = 43014
+    AnesthesiaConcurrencyReport = 43015
 End Enum
