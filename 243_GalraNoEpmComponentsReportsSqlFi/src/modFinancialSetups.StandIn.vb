@@ -1,0 +1,121 @@
+' Stand-in for the report setups that MITAREXFinancialRpts (and modEncounter's encounter report, for
+' its columns) calls and that no part holds: their SQL statements, temp tables and columns are given
+' nowhere, so each stops with an error that the report listing (129) shows, as 082's general
+' statements setup does, instead of handing the designer an empty or made-up report.
+Module modFinancialSetupsStandIn
+
+    Private Sub NotAvailable(ByVal sSetup As String)
+        Throw New NotSupportedException("The " & sSetup & " report definition is not available.")
+    End Sub
+
+    Public Sub NGSetupAgingCategoriesLineItem()
+        NotAvailable("aging categories by line item")
+    End Sub
+
+    Public Sub NGSetupAnesthesiaConcurrencyAuditLog()
+        NotAvailable("anesthesia concurrency audit log")
+    End Sub
+
+    Public Sub NGSetupCharges(ByVal reportType As String)
+        NotAvailable("charges")
+    End Sub
+
+    Public Sub NGSetupContractualAnalysis()
+        NotAvailable("contractual analysis")
+    End Sub
+
+    Public Sub NGSetupInsuranceDetail()
+        NotAvailable("insurance detail")
+    End Sub
+
+    Public Sub NGSetupInsuranceSummary()
+        NotAvailable("insurance summary")
+    End Sub
+
+    Public Sub NGSetupMonthlySIMAmountTransactions(ByVal bAmount As Boolean)
+        NotAvailable("monthly SIM transactions")
+    End Sub
+
+    Public Sub NGSetupMonthlyTransDetailPrimaryPayer()
+        NotAvailable("monthly transaction detail by primary payer")
+    End Sub
+
+    Public Sub NGSetupMonthlyTransDetail()
+        NotAvailable("monthly transaction detail")
+    End Sub
+
+    Public Sub NGSetupMonthlyTransSummary()
+        NotAvailable("monthly transaction summary")
+    End Sub
+
+    Public Sub NGSetupMonthlyTransSummaryPrimaryPayer()
+        NotAvailable("monthly transaction summary by primary payer")
+    End Sub
+
+    Public Sub NGSetupPayments()
+        NotAvailable("payments")
+    End Sub
+
+    Public Sub NGSetupRefunds()
+        NotAvailable("refunds")
+    End Sub
+
+    Public Sub NGSetupTransactionEncounterPayer(ByVal sType As String)
+        NotAvailable("transactions by encounter payer")
+    End Sub
+
+    Public Sub NGSetupAdjustments()
+        NotAvailable("adjustments")
+    End Sub
+
+    Public Sub NGSetupMonthlyChangeInAR(ByVal bPrimaryPayer As Boolean, ByVal bEncRate As Boolean)
+        NotAvailable("monthly change in A/R")
+    End Sub
+
+    Public Sub NGSetupCollectionReceivable(ByVal bPrimaryPayer As Boolean, ByVal sReportName As String)
+        NotAvailable("collection receivable")
+    End Sub
+
+    Public Sub NGSetupAgingCategoryByEncounter()
+        NotAvailable("aging categories by encounter")
+    End Sub
+
+    Public Sub NGSetupReasonCodesByLineItem(ByVal sType As String)
+        NotAvailable("reason codes by line item")
+    End Sub
+
+    Public Sub NGSetupProviderProdRVU()
+        NotAvailable("provider productivity RVU")
+    End Sub
+
+    Public Sub NGSetupMonthlySIMTransactionsSource()
+        NotAvailable("monthly SIM transactions by source")
+    End Sub
+
+    Public Sub NGSetupEncountersCols(ByVal sTitle As String)
+        NotAvailable("encounters (its columns)")
+    End Sub
+
+    ' The statements of the refunds setup above that its columns (modRefunds) name: the setup is held
+    ' nowhere, so the numbers only keep the three payers' statements apart.
+    Friend Enum ReportSource As Short
+        Encounter_Insurance1 = 24391
+        Encounter_Insurance2 = 24392
+        Encounter_Insurance3 = 24393
+    End Enum
+
+End Module
+
+Namespace Global.GalraNo.Epm.Components.Reports
+
+    ' The statements of the reason-codes-by-line-item setup above that its columns (modRsnCodeLnItm)
+    ' name: the setup is held nowhere, so the numbers only keep the statements apart.
+    Friend NotInheritable Class SqlReportConstants
+        Public Const UDS_DESCENDANCY_SQL_STATEMENT As Short = 24394
+        Public Const UDS_IHS_ELIG_STAT_SQL_STATEMENT As Short = 24395
+        Public Const UDS_TRIBAL_CLASS_SQL_STATEMENT As Short = 24396
+        Public Const UDS_PRIM_DENTAL_PROV_NAME_SQL_STATEMENT As Short = 24397
+        Public Const COMMUNITY_CODE_SQL_STATEMENT As Short = 24398
+    End Class
+
+End Namespace
