@@ -5,6 +5,9 @@ namespace GalraNo.EMR.Data
     /// <summary>The practice's diagnosis-screen preferences: the URLs of the external reference, clinical decision and patient-education sites.</summary>
     public class PracticePreferences
     {
+        /// <summary>The resource modules of the practice preferences' resources tab (200), by which its tables are named.</summary>
+        public enum ResourcesModules { Diagnosis, Procedure, Allergy, Medication, Lab }
+
         public string ExternalReferenceURL { get; private set; }
         public string ClinicalDecisionURL { get; private set; }
         public string ExternalPatientEducationURL { get; private set; }

@@ -30,6 +30,12 @@ Public Enum AlignConstants
     vbAlignNone = [Default]
     ' Person lookup (094): names its screens use.
     None = 9401
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    Dyn_lseLeft = Left
+    LeftCenter = Left
+    flexAlignLeftTop = Left
+    ftlftText = Left
+    SS_CELL_ALIGN_RIGHT_VCENTER = Right
 End Enum
 
 ''' <summary>
@@ -70,6 +76,13 @@ Public Enum HeaderStyles
     ' Person lookup (094): names its screens use.
     LabelHdr = 9401
     Text = 9402
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    HLeftStyle = Left
+    csLeftAligned = Left
+    HCenterStyle = Center
+    CheckBox = 200001
+    ComboBox = 200002
+    csRotated90 = 200003
 End Enum
 
 
@@ -107,10 +120,22 @@ Public Enum ListBoxButton
 End Enum
 
 
+''' <summary>
+''' Another version's column styles (200 Preferences): a hidden column (LBS_HIDE), and an edit-combo
+''' and a text-sort column with bits of their own, which ColumnStyle does not act on. They combine with Or.
+''' </summary>
+Public Enum ListBoxColumnStyleConstants
+    lsColHidden = ColumnStylesEx.LBS_HIDE
+    lsColEditCombo = &H100000
+    lsColSortText = &H200000
+End Enum
+
 Public Enum ListBoxGridStyleConstants
     gridNone = 0
     gridBoth = 1
     gridVert = 2
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    lsGridBoth = gridBoth
 End Enum
 
 
@@ -131,6 +156,14 @@ Public Enum ListBoxHeaderAppearance
     Outlook2007 = 9901
     ' Person lookup (094): names its screens use.
     blnFlat = headerText
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    None = headerNone
+    Flat = headerText
+    eFlat = headerText
+    HDR_Flat = headerText
+    Plain = headerText
+    Static3D = headerButton
+    lsHdrFlatWithButtons = 200001
 End Enum
 
 
@@ -158,6 +191,9 @@ Public Enum ListBoxScrollBarConstants
     ' Person lookup (094): names its screens use.
     ListBoxScrollBarHorizontal = scrollHorz
     sbBoth = scrollBoth
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    Neither = scrollNone
+    eSBNone = scrollNone
 End Enum
 
 
@@ -197,6 +233,10 @@ Public Enum ListBoxSort
     ' Person lookup (094): names its screens use.
     lbLabelSorting = 9401
     lbNumericSorting = 9402
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    lbsAscending = sortAscending
+    mmSortStringAscending = sortAscending
+    mmSortStringDescending = sortDescending
 End Enum
 
 Public Enum ListboxNoFocusStyle
@@ -207,6 +247,8 @@ Public Enum ListboxNoFocusStyle
     lbNoHighlight = noFocusNothing
     ' Another version's name (166 SystemSetup): the selection stays shown once focus leaves.
     ShowInvisible = noFocusKeepSel
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    Disabled = 200001
 End Enum
 
 Public Enum ListboxSelectStyle
@@ -221,6 +263,8 @@ Public Enum ListboxSelectStyle
     ' Another version's names (229 ReportsFilter).
     Region = 9901
     lsHighlightCellText = 9902
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    [Dim] = 200001
 End Enum
 
 
@@ -231,6 +275,9 @@ Public Enum ListboxTreeLineStyle
     treeDotted0 = 3
     ' Another version's name (166 SystemSetup).
     TreeLines = treeShown
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    Dots = treeDotted
+    TREE_LINE_OS = 200001
 End Enum
 
 
@@ -244,6 +291,8 @@ Public Enum ListboxButtonStyle
     buttonAll = 2
     ' Another version's name (166 SystemSetup): expand buttons on every parent.
     ShowButtons = buttonsAll
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    CheckBox = 200001
 End Enum
 
 ''' <summary>
@@ -263,6 +312,13 @@ Public Enum PictureHAlignments
     ' Person lookup (094): names its screens use.
     PicCenter = Center
     PictureLeft = Left
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    HALeft = Left
+    HACenter = Center
+    NGEPMPicAlignCenter = Center
+    lbCenterPicture = Center
+    mmCenter = Center
+    phCenter = Center
 End Enum
 
 ''' <summary>

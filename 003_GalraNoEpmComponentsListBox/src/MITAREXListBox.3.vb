@@ -252,7 +252,7 @@ Partial Public Class MITAREXListBox
 		End If
 	End Sub
 
-	Public Sub Drag(ByVal iAction As Integer)
+	Public Sub Drag(Optional ByVal iAction As Integer = 1)
 		' Only action 1 starts a drag, and the whole control is the drag data.
 		If iAction = 1 Then
 			Me.grd.DoDragDrop(Me, DragDropEffects.Copy Or DragDropEffects.Move Or DragDropEffects.Link Or DragDropEffects.Scroll)

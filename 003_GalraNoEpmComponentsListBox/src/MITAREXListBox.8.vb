@@ -76,6 +76,19 @@ Partial Public Class MITAREXListBox
 		NextControlOnLastCell = 2
 	End Enum
 
+	' Another version's item-data position (200 Preferences): the item data at the start of the
+	' row, where AddItem puts it; the row is appended (AddItem's default position).
+	Public Enum _ItemData_Position
+		ITM_BEGINNING = -333
+	End Enum
+
+	' Another version's column styles (200 Preferences): none, and a header column, whose bit
+	' ColumnStyle does not act on.
+	Public Enum eColumnStyle
+		csNone = ColumnStylesEx.colStyleNone
+		csHeader = &H400000
+	End Enum
+
 	Public Enum CharModes
 		OneCharacter = 0
 		AllCharacters = 1
@@ -104,6 +117,13 @@ Partial Public Class MITAREXListBox
 		MITAREX_FILTER = 9406
 		ModeNormal = 9407
 		NumericText = 9408
+		' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+		ALL = AllCharacters
+		Alhpa = 200001
+		ChrSearchAnywhere = 200002
+		Dyn_lseCharModeString = 200003
+		NumberOnly = 200004
+		Tangent = 200005
 	End Enum
 
 	''' <summary>

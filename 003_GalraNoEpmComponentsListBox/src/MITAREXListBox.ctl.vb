@@ -340,7 +340,7 @@ Partial Public Class MITAREXListBox
     End Sub
 
 
-    Public Function TextMatrix(ByVal iRow As Integer, ByVal iCol As Integer, Optional ByVal sKey As String = Nothing) As String
+    Public Function TextMatrix(ByVal iRow As Integer, Optional ByVal iCol As Integer = 0, Optional ByVal sKey As String = Nothing) As String
         ' column is from right to left 
         Dim r As Infragistics.Win.UltraWinGrid.UltraGridRow = GetRow(iRow, sKey)
 

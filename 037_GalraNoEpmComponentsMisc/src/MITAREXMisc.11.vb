@@ -8,6 +8,16 @@ Imports GalraNo.Epm.Components.Misc.MITAREXMisc
 Partial Public Class MITAREXMisc
 	Inherits MarshalByRefObject
 
+	' The spread's all-rows and all-columns index (-1), by the names the preference screens (200)
+	' give it.
+	Public Enum RowConstants
+		SS_ALLROWS = -1
+	End Enum
+
+	Public Enum ColConstants
+		SS_ALLCOLS = -1
+	End Enum
+
 End Class
 
 #Region " MITAREXMisc Constants "
@@ -183,6 +193,12 @@ Public Enum HelpFileEnum
 	PersonLookup = 9402
 	PracticeManagement = GalraNo_EPM
 	PT_HELP = 9403
+	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+	Prefs = 200001
+	SystemSetup = 200002
+	UserPreferences = 200003
+	Utils = 200004
+	mmPopup = 200005
 End Enum
 
 ''' <summary>
@@ -270,6 +286,12 @@ Public Enum HelpTopicEnum
 	PER_LOOKUP_IMAGES = 9401
 	PT_LOOKUP = Patient_Lookup
 	PT_PLLOOKUP = 9402
+	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+	Appt_Group = 200001
+	EnterprisePreferences = 200002
+	PrefUserProfileLocationsTab = 200003
+	UserPreferences = 200004
+	mnuPrefPreferencesApp = 200005
 End Enum
 
 ''' <summary>
@@ -335,6 +357,8 @@ Public Enum LookupSearchStatus
 	ngPatientSelected = ngLookupStatusFoundPatient
 	ngSearchAdd = 9407
 	ngSearchFiles = 9408
+	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+	Success = 200001
 End Enum
 
 ''' <summary>
@@ -479,6 +503,9 @@ Public Enum SourceApplication
 	Publisher = 13902
 	DORVIVIA = 13903
 	[Case] = 13904
+	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+	frmPracticePrefs = 200001
+	ngChart = 200002
 End Enum
 
 ''' <summary>

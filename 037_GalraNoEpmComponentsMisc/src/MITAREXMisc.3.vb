@@ -65,7 +65,7 @@ ErrorHandler:
     ' *************************************************************************************
     Public Function StringParse(ByVal sText As String,
                                 ByVal sSeparator As String,
-                                ByVal iFrom As Integer,
+                                Optional ByVal iFrom As Integer = 0,
                                 Optional ByVal iThru As Integer = 0) As String
 
         Dim iEndsWithSeparator As Integer

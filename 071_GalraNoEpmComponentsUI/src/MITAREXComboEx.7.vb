@@ -536,6 +536,13 @@ Partial Public Class MITAREXComboEx
         GrandeTextFill_AutoComplete = 9402
         StandardCombo = DropDownCombo
         TextList = 9403
+        ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+        CBX_DropDownList = DropDownList
+        ComboStyleDropDownList = DropDownList
+        NGComboBoxDropDownList = DropDownList
+        NKDropDownList = DropDownList
+        Dropdown = DropDownCombo
+        SuggestAppend = 200001
     End Enum
 
 

@@ -4459,6 +4459,13 @@ Partial Public Class MITAREXSpread
         ScrollBarsBoth = 3
         ScrollBarTrackOff = 4
 
+        ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+        SS_SCROLLBAR_BOTH = ScrollBarsBoth
+        SS_SCROLLBAR_NONE = ScrollBarsNone
+        ssScrollBarsAutoBoth = ScrollBarsBoth
+        ssScrollBarsBoth = ScrollBarsBoth
+        ssScrollBarsNone = ScrollBarsNone
+        ssScrollBarsVerticalOnly = ScrollBarsVertical
     End Enum
 
     Public Enum SortByConstants
@@ -4514,11 +4521,15 @@ Partial Public Class MITAREXSpread
         ''' </summary>
         CellTypePercent = 14
         CellTypeFloat = 14
+        ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+        ssCellTypeComboBox = CellTypeComboBox
     End Enum
     Public Enum UserResizeConstants2
         UserResizeDefault = 0
         UserResizeOn = 1
         UserResizeOff = 2
+        ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+        SS_USER_RESIZE_ON = UserResizeOn
     End Enum
     Public Enum UserResizeConstants
         UserResizeNone = 0
@@ -4526,11 +4537,16 @@ Partial Public Class MITAREXSpread
         UserResizeRows = 2
         UserResizeBoth = 3
 
+        ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+        UserResizeOff = UserResizeNone
+        ssResizeOff = UserResizeNone
     End Enum
     Public Enum HeaderDisplayConstants
         DispBlank = 0
         DispNumbers = 1
         DispLetters = 2
+        ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+        ssHeadersOff = DispBlank
     End Enum
 
     Public Enum PositionConstants
@@ -4594,3 +4610,11 @@ Partial Public Class MITAREXSpread
 #End Region
 
 End Class
+
+''' <summary>
+''' The spread's user column actions by the name the enterprise preferences (200) set:
+''' the default action. UserColAction keeps no value.
+''' </summary>
+Public Enum UserColAction
+    [Default] = 0
+End Enum

@@ -108,6 +108,8 @@ Public Enum SearchMode
     ngSearchHOH
     ngLoadSupportRole
 
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    fSelectOrAddModify = 200001
 End Enum
 Public Enum ViewByDefaultValues
     ngViewByUndefined

@@ -79,6 +79,11 @@ Public Enum Limit
     ' no counterpart here.
     RtsProviders = ngRTSProvider
     PRODUCTS = 9601
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    AdvisorStations = 200001
+    BarcodeEngineStations = 200002
+    Enable = 200003
+    Print_Letter = 200004
 End Enum
 
 ''' <summary>
@@ -193,6 +198,25 @@ Public Enum Product
     Insurance_Node = 9401
     ngCharting = 9402
     ngDocuSys = 9403
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    ElectronicHealthRecord = ngEMR
+    Imaging = ngImaging
+    OCR = ngICSOCR
+    PracticeManagement = ngEPM
+    Account = 200001
+    AdministrativeForms = 200002
+    EOB_ImageRedact_Pkg = 200003
+    EPM_BARCODE = 200004
+    Inventory = 200005
+    MIL = 200006
+    ModifyV3Search = 200007
+    NGEScanning = 200008
+    Security = 200009
+    Template_Design = 200010
+    ngEPMAdvisor = 200011
+    ngICSBarcodeEngine = 200012
+    pImaging2 = 200013
+    pPTEVB = 200014
 End Enum
 
 Public Enum LimitType

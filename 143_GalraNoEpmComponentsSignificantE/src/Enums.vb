@@ -323,6 +323,8 @@ Public Enum EventIDConstants
 	PatientAddressChanged = 9429
 	PersonPatientLookupCriteria = 9430
 	PrivacyNoticeModified = 9431
+	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+	Encounters_Bill_Status = 200001
 End Enum
 
 
@@ -393,6 +395,8 @@ Public Enum SourceIDConstants
 	gcAccountMaint = mmSourceAccountID
 	ngSourcePerson = mmSourcePersonID
 	sourceid_chart = mmSourceIDChart
+	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+	mmPersonID = mmSourcePersonID
 End Enum
 
 ''' <summary>

@@ -6,6 +6,10 @@ Public Enum AddRemoveStatus
     ngSearchUndefined = 0
     ngSearchCancelled = 1
     ngSearchCompleted = 2
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    mmCmdOK = ngSearchCompleted
+    Items_Added_Flag = 200001
+    Save = 200002
 End Enum
 
 ''' <summary>
@@ -270,4 +274,10 @@ Public Enum AddRemoveSearchMode
     tdl_codes = 9966
     ' Person lookup (094): names its screens use.
     SetRaceOrder = 9401
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    ImmunizationVaccineOrder = 200001
+    PreferredRHIOs = 200002
+    Test_Search = 200003
+    gclRCHMultiRHIOLst = 200004
+    mmModeEntities = 200005
 End Enum

@@ -343,6 +343,8 @@ L1:
     Public Enum PrintDialogSettings
         pdsPrint = 0
         pdsPageSetup = 1
+        ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+        Printer = pdsPrint
     End Enum
 
 #End Region

@@ -28,6 +28,19 @@ Public Enum StatusMsgCalls
     ngMMStatusMsgClear = mmStatusReady
     QBExecuting = 9404
     SetMsg = 9405
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    MMSM_ClearAll = mmStatusReady
+    READY = mmStatusReady
+    READY_INIT = mmStatusReady
+    STATUS_MSG_CLEAR = mmStatusReady
+    STATUS_MSG_DEFAULT = mmStatusReady
+    mmClear = mmStatusReady
+    mmStatusClear = mmStatusReady
+    MMStatusFinal = 200001
+    MMStatusWait = 200002
+    STATUS_MSG_TEXT = 200003
+    StartClock = 200004
+    StopClock = 200005
 End Enum
 ''' <summary>
 ''' Message codes that modules send each other, matched by their numeric value. The members are not
@@ -311,6 +324,19 @@ Public Enum QBCalls
     WhichButtonPressed = 9425
     ' Posted by the encounter payer (139) after a person was changed from its relations list.
     Unload = 13901
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    BadDebtRoleMatrixCorrectedToPlayBook = 200001
+    CLST_refreshAssignList = 200002
+    MMPBPrinterSettingsDirty = 200003
+    MMPBUserPrefUpdate = 200004
+    NotifyPreferencesUpdate = 200005
+    OpenItemsToTracking = 200006
+    QB_REFRESHSEARCHLIST = 200007
+    ResetPreferences = 200008
+    cmPBCallGalraNo_Message_Recalc_Toolbar = 200009
+    cmPBCallGalraNo_Message_Refresh_Preferences = 200010
+    mmSetNewDefaultPrinter = 200011
+    mmdefaultUserPrefsClosed = 200012
 End Enum
 
 ''' <summary>

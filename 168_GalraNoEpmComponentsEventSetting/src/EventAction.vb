@@ -72,4 +72,36 @@ Public Enum EventAction
     TestForVbNull = 9428
     TextBoxNumeric = 9429
     TextBoxPhone = 9430
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    ClickEvent = ngEAClickCombo
+    DropDown = ngEADownArrowCombo
+    ECLICK = ngEAClickCombo
+    FromClickEvent = ngEAClickCombo
+    Process_Down_Arrow_Event = ngEADownArrowCombo
+    SSNMask = ngEALoadSSN
+    UseClick = ngEAClickCombo
+    eaClick = ngEAClickCombo
+    eaDropDown = ngEADownArrowCombo
+    AreaCodeMask = 200001
+    CloseList = 200002
+    DropDownHasChanged = 20001 ' in Short's range: the screens pass it as Short
+    EA_GotFocus = 200004
+    EA_PopupList = 200005
+    EKEYDOWN = 200006
+    Execute_Click_Selected_Event = 200007
+    FromKeyDownEvent = 200008
+    ItemData = 200009
+    KEYDOWN = 200010
+    MoveNext = 200011
+    TextHasChanged = 20002 ' in Short's range: the screens pass it as Short
+    [USING] = 200013
+    UseKeyDown = 200014
+    eSElected = 200015
+    eSOpen = 200016
+    eaSetFocus = 200017
+    eaSetObject = 200018
+    eeaKeyDown = 200019
+    mmSelectedIndexChanged = 200020
+    ngCloseUp = 200021
+    ngGotFocus = 200022
 End Enum

@@ -50,6 +50,8 @@ Public Enum DBMSList
   DBMS_MSSQL = ngSqlServer
   ORACLE11G = ngOracle
   os400 = ngOracle
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    mmOracle = ngOracle
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.

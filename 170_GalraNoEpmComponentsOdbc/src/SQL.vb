@@ -557,6 +557,31 @@ Public Enum TransTypeFormat
     offShortDate = mmFormatDateChar8
     FormatUserName = mmFormatFullName
     FormatDateTimeSQL = mmFormatDateTimeMMDDYY
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above
+    ' (new values in Short's range: FormatCol and VarFormat keep a Short).
+    FormatDate = mmFormatDate
+    FormatInt = mmFormatInt
+    ITypeNoFormat = mmFormatText
+    TransFormatNumber = mmFormatInt
+    TransFormatText = mmFormatText
+    ngName = mmFormatFullName
+    ngNoFormat = mmFormatText
+    ngNumber = mmFormatInt
+    ngString = mmFormatText
+    tiMONEY = mmFormatMoney
+    tiSQLSTR = mmFormatText
+    toInt = mmFormatInt
+    toQuote = mmFormatText
+    HideText = 20001
+    ngDBMedium = 20002
+    ngDBxMLFormat = 20003
+    ngDateList = 20004
+    ' Preferences (200): the number and money formats of its budget and fee columns; no format above stands for them.
+    SingleNum = 20005
+    SingleNumForeign = 20006
+    Dollar = mmFormatMoney
+    ' Preferences (200): the budget tab's number columns.
+    Number = mmFormatInt
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -641,6 +666,27 @@ Public Enum SignatureFormat
     NoSigning = mmSigNone
     ' The signature the encounter payer's note insert (139) asks for; no format above stands for it.
     PAD = -13901
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    FULL_FORMAT = mmSigFull
+    mmSigUnInit = mmSigNone
+    sfNone = mmSigNone
+    AddNoneCommit = -200001
+    [GalraNo] = -200002
+    Permanent = -20001 ' in Short's range: the screens pass it as Short
+    Recordset = -200004
+    SignatureBlankTS = -200005
+    [String] = -200006
+    mmSig = -200007
+    mmSigOverWrite = -200008
+    ngOnly = -200009
+    ngSignKey = -200010
+    ngSignKeysOEncKeyIdent = -200011
+    ngTimestampAlt = -200012
+    ngTimestampk = -200013
+    sfDefault = -200014
+    ssOverwrite = -200015
+    tiSIG = -200016
+    xlSignatureNTUser = -200017
 End Enum
 
 ''' <summary>

@@ -384,6 +384,22 @@ Public Enum PermPosOperation
     OP_CHGTRAN_UPD = 13905
     OP_CHGTRAN_DEL = 13906
     PsclProgramList_txtICD9 = 13907
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    ManageOneClick = 200001
+    ModifyPreventExecutionAccess = 200002
+    PermPosMovements = 200003
+    SetupReportService = ngReportsChangeReportServerSettings
+    mm3MPref = 200005
+    mmInboxPref = 200006
+    mmMedicationHistoryPref = 200007
+    mmOtherEnclosuresPref = 200008
+    mmOutboxPref = 200009
+    mmRedactedDocsPref = 200010
+    mmReportsDocsPref = 200011
+    mmReturnMailPref = 200012
+    mmSignDocPref = 200013
+    mmTrashPref = 200014
+    mmWebServicesPref = 200015
 End Enum
 
 ''' <summary>
@@ -732,4 +748,6 @@ Public Enum PermPosModule
     PersonDemographics = 9412
     PositionEmployer = 9413
     subPM = 9414
+    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    mmUserPreferences = ngUserPreferenceSecure
 End Enum

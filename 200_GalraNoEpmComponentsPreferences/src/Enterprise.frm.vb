@@ -304,6 +304,12 @@ FormLoad_Error:
     mmSQLUpdateICSStorageLocation
     mmSQLSaveClientDefinedInfo
     mmSQLLoadRHIOs
+    ' The names the SQL steps of frmEnterprisePrefs.4.vb are written under.
+    eExecute = mmSQLUpdateICSStorageLocation
+    eGetPrefs = mmSQLLoad
+    eGetPrefsII = mmSQLGetData
+    eGetRHIOList = mmSQLLoadRHIOs
+    eUpdatePrefs = mmSQLUpdate
   End Enum
 
   Private Sub chkBirthMothersFullName_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkBirthMothersFullName.CheckStateChanged

@@ -279,6 +279,11 @@ Public Class MITAREXPreferences
     End Sub
 
 
+    ' The two SSN preferences the practice preferences' SSN exclusion check reads: SSN required on
+    ' the appointment search (the inspections spread) and on the patient chart (the COTS spread).
+    Public Const PREFERENCE_SSN_ENTRY_REQUIRED As App.PreferenceKeyID = App.PreferenceKeyID.mmASRequireSSN
+    Public Const PREFERENCE_PREC_PROTECTED_SSN As App.PreferenceKeyID = App.PreferenceKeyID.mmChartRequireSSN
+
     Public Const ClassId As String = "450A1A93-AF08-405D-BCD8-15C13B00C407"
     Public Const InterfaceId As String = "C9538E14-E314-4B46-960B-F0E5393D8534"
     Public Const EventsId As String = "520BC974-BB0A-42B7-A24B-575FEBD62551"

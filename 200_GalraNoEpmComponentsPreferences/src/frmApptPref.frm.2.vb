@@ -274,7 +274,7 @@ Partial Friend Class frmApptPref
                If sFields <> vbNullString Then
                    ' This drops the leading comma, so ",20,1,25" becomes "20,1,25". If nothing is
                    ' checked the string stays empty and preference_order is stored as ''.
-                   sFields = Right(sFields, Len(sFields) - 1)
+                   sFields = Strings.Right(sFields, Len(sFields) - 1)
                End If
 
                ' The delay is inserted without quotes, so the spinner text must be a plain number

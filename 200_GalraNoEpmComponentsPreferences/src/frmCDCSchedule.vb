@@ -341,11 +341,11 @@ Friend Class frmCDCSchedule
         With gcMisc
 
             '===== Set image of Image control from ImageList =====
-            .SetupCommandButton(cmdOK, "")
-            .SetupCommandButton(cmdCancel, "")
-            .SetupCommandButton(cmdWhoWhen, "WHOWHEN")
-            .SetupImage(imgHide, "GROUCHO")
-            .SetupImage(imgCDCSchedule, "CDCSCHEDULE")
+            Images.MITAREXImages.SetupCommandButton(cmdOK, "")
+            Images.MITAREXImages.SetupCommandButton(cmdCancel, "")
+            Images.MITAREXImages.SetupCommandButton(cmdWhoWhen, "WHOWHEN")
+            Images.MITAREXImages.SetupImage(imgHide, "GROUCHO")
+            Images.MITAREXImages.SetupImage(imgCDCSchedule, "CDCSCHEDULE")
 
         End With
 

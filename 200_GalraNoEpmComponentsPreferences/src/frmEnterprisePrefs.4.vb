@@ -889,7 +889,7 @@ Partial Friend Class frmEnterprisePrefs
         '
 
 LocalError:     'L O C A L   E R R O R
-        gcMisc.MMErrorMsg(Err, TypeName(Me), "SQL")
+        gcMisc.MMErrorMsg(Err, Information.TypeName(Me), "SQL")
         GoTo Exit_Renamed
         '
 

@@ -53,7 +53,7 @@ Friend Class frmNotifyUsers
     ''' </summary>
     Private GrpID As Integer
     Private GrpName As String
-    Private mfrmCaller As System.Windows.Forms.Form
+    Private mfrmCaller As Object
     Private mclstAddress As New MITAREXListBox
     Private mclstMembers As New MITAREXListBox
     Private pDrag As Image = New Bitmap(1, 1)

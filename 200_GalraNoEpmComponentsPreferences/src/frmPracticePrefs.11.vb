@@ -606,15 +606,15 @@ ErrorHandler:
             ' The message column is always quoted.
             If bRead Then
                 .Trans = "select"
-                .set_FormatCol(2, TransTypeFormat.toInt)
+                .FormatCol(2) = TransTypeFormat.toInt
             Else
                 .Trans = "update"
-                .set_FormatCol(2, TransTypeFormat.toQuote)
+                .FormatCol(2) = TransTypeFormat.toQuote
             End If
             .Table = "advisor_messages"
             .Columns = "message,href_link"
             .Where = "where practice_id = '" & gcMisc.PracticeID & "' AND group_id = 8" 'GroupID 8 is for Med Nec Prefs
-            .set_FormatCol(1, TransTypeFormat.toQuote)
+            .FormatCol(1) = TransTypeFormat.toQuote
         End With
         'NOTE:  when adding more prefs, need to modify this to use a collection.
         ReDim moTrans(2)

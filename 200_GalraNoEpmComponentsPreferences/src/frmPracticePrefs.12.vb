@@ -83,19 +83,19 @@ Partial Friend Class frmPracticePrefs
             ' slot at the same position, or every later field shifts.
             ReDim moTrans(9)
             moTrans(1) = txtMinPay
-            mcTrans.set_FormatCol(1, TransTypeFormat.Dollar)
+            mcTrans.FormatCol(1) = TransTypeFormat.Dollar
             moTrans(2) = spnData.Item(2)
-            mcTrans.set_FormatCol(2, TransTypeFormat.Number)
+            mcTrans.FormatCol(2) = TransTypeFormat.Number
             moTrans(3) = spnData.Item(3)
-            mcTrans.set_FormatCol(3, TransTypeFormat.Number)
+            mcTrans.FormatCol(3) = TransTypeFormat.Number
             moTrans(4) = txtPercentOfSelfPay
-            mcTrans.set_FormatCol(4, TransTypeFormat.Number)
+            mcTrans.FormatCol(4) = TransTypeFormat.Number
             moTrans(5) = spnData.Item(17)
-            mcTrans.set_FormatCol(5, TransTypeFormat.Number)
+            mcTrans.FormatCol(5) = TransTypeFormat.Number
             moTrans(6) = spnData.Item(16)
-            mcTrans.set_FormatCol(6, TransTypeFormat.Number)
+            mcTrans.FormatCol(6) = TransTypeFormat.Number
             moTrans(7) = spnData.Item(18)
-            mcTrans.set_FormatCol(7, TransTypeFormat.Number)
+            mcTrans.FormatCol(7) = TransTypeFormat.Number
             moTrans(8) = cboBudgetDunning
             moTrans(9) = cboBudgetAgency
 
@@ -191,7 +191,7 @@ Partial Friend Class frmPracticePrefs
         moTrans(1) = txtStateUD1
         moTrans(2) = txtStateUD2
         moTrans(3) = txtMinAmt
-        mcTrans.set_FormatCol(3, TransTypeFormat.SingleNum)
+        mcTrans.FormatCol(3) = TransTypeFormat.SingleNum
         moTrans(4) = cboStmtAging
         moTrans(5) = chkState(6)
         moTrans(6) = chkState(5)
@@ -216,14 +216,14 @@ Partial Friend Class frmPracticePrefs
         moTrans(21) = chkState(2)
         moTrans(22) = chkState(1)
         moTrans(23) = txtStmtCountDollar
-        mcTrans.set_FormatCol(23, TransTypeFormat.SingleNumForeign)
+        mcTrans.FormatCol(23) = TransTypeFormat.SingleNumForeign
         moTrans(24) = txtStmtCountPercent
-        mcTrans.set_FormatCol(24, TransTypeFormat.SingleNumForeign)
+        mcTrans.FormatCol(24) = TransTypeFormat.SingleNumForeign
         moTrans(25) = chkState(10)
         moTrans(26) = chkState(11)
         moTrans(27) = chkState(12)
         moTrans(28) = txtMaxAmt
-        mcTrans.set_FormatCol(28, TransTypeFormat.SingleNum)
+        mcTrans.FormatCol(28) = TransTypeFormat.SingleNum
         moTrans(29) = chkSuppressSSN
 
         iReply = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))

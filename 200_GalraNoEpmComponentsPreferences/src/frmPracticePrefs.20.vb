@@ -119,7 +119,7 @@ Partial Friend Class frmPracticePrefs
       For i = 1 To 45
         .Col = 2
         .Row = i
-        .CellType = UI.CellTypeConstants.CellTypePicture
+        .CellType = UI.MITAREXSpread.CellTypeConstants.CellTypePicture
         .TypePictCenter = True
         .TypePictMaintainScale = False
         .TypePictStretch = False
@@ -193,7 +193,7 @@ Partial Friend Class frmPracticePrefs
           ' Row 4 is a header and never gets a tick, even though at iCol = 4 the condition reads
           ' data column 3.
           If .Row <> 4 Then
-            .CellType = UI.CellTypeConstants.CellTypePicture
+            .CellType = UI.MITAREXSpread.CellTypeConstants.CellTypePicture
             .TypePictCenter = True
             .TypePictMaintainScale = False
             .TypePictStretch = False

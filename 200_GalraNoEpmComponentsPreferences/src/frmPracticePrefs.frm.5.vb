@@ -682,7 +682,7 @@ ErrHandler:
     ''' Moves the encounter to history status 'H'. It also clears its pre-list and zero-balance
     ''' flags and moves its charges with source_type 'V' to 'H'.
     ''' </summary>
-    Private Sub UpdateEncounterStatus(ByRef sEncID As String)
+    Private Sub UpdateEncounterStatus(Optional ByRef sEncID As String = "")
         '****************************************************************
         '*  Update the Encounter status - only once
         '*  Change indicator - needs to be moved to audit.xx cf

@@ -326,7 +326,7 @@ ErrorHandler:
         'Check license if necessary
         If chkBarcode.CheckState = CheckState.Checked Then
             'Attempting ot register barcode so check the license
-            If gcLicense.IsLicenseValid(GalraNo.Shared.Licensing.License.Product.EPM_BARCODE) Then
+            If gcLicense.ValidateLicense(GalraNo.Shared.Licensing.License.Product.EPM_BARCODE) Then
                 'Good we are done
                 bLicensed = True
             Else

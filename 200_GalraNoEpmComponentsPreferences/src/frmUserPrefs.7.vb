@@ -21,6 +21,9 @@ Partial Friend Class frmUserPrefs
     Private Enum TaskAssignedToConstants
         ngAssignedToUsers = 1
         ngAssignedToGroups
+        ' The names the task tab's load and save use.
+        mmTaskAssignedToUser = ngAssignedToUsers
+        mmTaskAssignedToGroup = ngAssignedToGroups
     End Enum
 
     ''' <summary>

@@ -1948,4 +1948,44 @@ Public Enum PreferenceKeyID As Integer
     ALTERNATE_USER_DEFINED_1_36 = 43013
     ALTERNATE_USER_DEFINED_2_37 = 43014
     AnesthesiaConcurrencyReport = 43015
+    ' Practice preferences the preference screens (200) read and write; no key above stands for them.
+    APPTS_PREF_DEFAULT_DAY_VIEW_START_TIME = 200001
+    CHSystemAlerts_PrefKeyID = 200002
+    Case_Description_Display_pref = 200003
+    NGQSUserName_PrefKeyID = 200004
+    NxCCMerchantID_PrefKeyID = 200005
+    NxCCSecurePath_PrefKeyID = 200006
+    OverrideHideDiscount = 200007
+    Patinfo_user_defined_text_1 = 200008
+    Patinfo_user_defined_text_2 = 200009
+    Patinfo_user_defined_text_3 = 200010
+    Patinfo_user_defined_text_4 = 200011
+    PhoneticSearchOption = 200012
+    PractApptCalCalendarStart = 200013
+    PractApptCalDisplayResourceIntervals = 200014
+    Timemgmt_user_defined_text_1 = 200015
+    Timemgmt_user_defined_text_2 = 200016
+    UseNewSearch = 200017
+    eLtrDefaultDefunctForm = 200018
+    eLtrDefaultDeliquentForm = 200019
+    eLtrDefaultFinalForm = 200020
+    eLtrDefaultFirstForm = 200021
+    eLtrDefaultMissedForm = 200022
+    eLtrDefaultNormalForm = 200023
+    eLtrDefaultUnderpayForm = 200024
+    mmAppts_UserDefined1_Label = 200025
+    mmAppts_UserDefined2_Label = 200026
+    patient_5th_UDT_pref = 200027
+    patient_6th_UDT_pref = 200028
+    patient_7th_UDT_pref = 200029
+    patient_8th_UDT_pref = 200030
+    timemgmt_user_defined_text_3 = 200031
+    timemgmt_user_defined_text_4 = 200032
+    timemgmt_user_defined_text_5 = 200033
+    timemgmt_user_defined_text_6 = 200034
+    timemgmt_user_defined_text_7 = 200035
+    timemgmt_user_defined_text_8 = 200036
+    ' The system constants group the practice preferences (200) read as SystemConstants.<key>: SystemConstants names the group, not a key, and the key reads as the member after it.
+    SystemConstants = 200101
+    SocSecNoMask = 200102
 End Enum
