@@ -6,7 +6,7 @@ namespace GalraNo.Hie.Discrete.Model
     /// <summary>
     /// A problem, allergy or medication: coded, with the time it applied and its status.
     /// </summary>
-    public class HealthIssue : ImportableCodableEntity
+    public partial class HealthIssue : ImportableCodableEntity
     {
         public DateTime? DateStarted { get; set; }
 
@@ -15,7 +15,7 @@ namespace GalraNo.Hie.Discrete.Model
         public ImportableCodableEntity Status { get; set; }
     }
 
-    public class Medication : HealthIssue
+    public partial class Medication : HealthIssue
     {
         public string GenericName { get; set; }
 
@@ -61,7 +61,7 @@ namespace GalraNo.Hie.Discrete.Model
         public ValueWithUnit HighValue { get; set; }
     }
 
-    public class Allergy : HealthIssue
+    public partial class Allergy : HealthIssue
     {
         /// <summary>
         /// An intolerance rather than an allergy.
@@ -91,7 +91,7 @@ namespace GalraNo.Hie.Discrete.Model
     {
     }
 
-    public class Problem : HealthIssue
+    public partial class Problem : HealthIssue
     {
         public Problem()
         {
@@ -106,7 +106,7 @@ namespace GalraNo.Hie.Discrete.Model
         public ImportableCodableEntity Severity { get; set; }
     }
 
-    public class Procedure : ImportableCodableEntity
+    public partial class Procedure : ImportableCodableEntity
     {
         public Procedure()
         {

@@ -6,7 +6,7 @@ namespace GalraNo.Hie.Discrete.Model
     /// An item read from an incoming document and offered for import: its name, the id it has in
     /// the sending system and who sent it. Items without a source are not offered.
     /// </summary>
-    public abstract class ImportableEntity
+    public abstract partial class ImportableEntity
     {
         public string Name { get; set; }
 
@@ -21,7 +21,7 @@ namespace GalraNo.Hie.Discrete.Model
     /// <summary>
     /// An item identified by codes (a drug, a problem, a status...).
     /// </summary>
-    public class ImportableCodableEntity : ImportableEntity
+    public partial class ImportableCodableEntity : ImportableEntity
     {
         public ImportableCodableEntity()
         {

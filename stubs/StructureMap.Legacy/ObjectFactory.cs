@@ -28,5 +28,11 @@ namespace StructureMap
         {
             return container.GetInstance<T>();
         }
+
+        /// <summary>An explicit constructor argument for the next GetInstance.</summary>
+        public static IExplicitProperty With(string argName)
+        {
+            return container.With(argName);
+        }
     }
 }

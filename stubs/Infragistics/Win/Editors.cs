@@ -28,7 +28,7 @@ namespace Infragistics.Win
     }
 
     /// <summary>The choices of a drop-down column.</summary>
-    public class ValueList
+    public partial class ValueList
     {
         public ValueListItemsCollection ValueListItems { get; } = new ValueListItemsCollection();
         /// <summary>Whether the list is dropped down under its cell; the stand-in never drops it down.</summary>

@@ -80,3 +80,13 @@ namespace Infragistics.Win.Misc
         }
     }
 }
+
+namespace Infragistics.Win.Misc
+{
+    /// <summary>Stand-in for the grid-bag layout panel: a panel that lays its controls out as the form places them.</summary>
+    public class UltraGridBagLayoutPanel : Panel, System.ComponentModel.ISupportInitialize
+    {
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+}

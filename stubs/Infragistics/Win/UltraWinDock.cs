@@ -23,7 +23,9 @@ namespace Infragistics.Win.UltraWinDock
     public enum DockedState { Docked, Floating }
     public enum DragWindowStyle { Standard, Layered, LayeredIfSupported, Outline, OutlineWithCursor, TexturedSemiTransparent }
     public enum AnimationSpeed { StandardSpeed, StandardSpeedPlus1, StandardSpeedPlus2, StandardSpeedPlus3, StandardSpeedPlus4, StandardSpeedMinus1, StandardSpeedMinus2 }
-    public enum WindowStyle { Standard, Office2000, OfficeXP, Office2003, VisualStudio2005, WindowsXP }
+    public enum WindowStyle { Standard, Office2000, OfficeXP, Office2003, VisualStudio2005, WindowsXP, WindowsVista }
+    public enum CaptionStyle { Standard, VisualStudio2005, WindowsVista }
+    public enum ChildPaneStyle { HorizontalSplit, VerticalSplit, TabGroup, SlidingGroup }
     public enum CaptionButtonAlignment { Default, Left, Right }
 
     /// <summary>Appearances of a pane's caption, tab and body.</summary>
@@ -71,6 +73,8 @@ namespace Infragistics.Win.UltraWinDock
         public Size FlyoutSize { get; set; }
         public Rectangle OriginalControlBounds { get; set; }
         public bool Pinned { get; set; } = true;
+        public string TextTab { get; set; } = string.Empty;
+        public void Pin() { Pinned = true; }
 
         public bool Closed
         {
@@ -91,6 +95,7 @@ namespace Infragistics.Win.UltraWinDock
     public class DockAreaPane : DockablePaneBase
     {
         public DockAreaPane(DockedLocation location, Guid id) : base(id) { DockedLocation = location; }
+        public DockAreaPane(DockedLocation location) : this(location, Guid.NewGuid()) { }
         public DockedLocation DockedLocation { get; set; }
         public Guid DockedBefore { get; set; }
         public Point FloatingLocation { get; set; }
@@ -125,6 +130,7 @@ namespace Infragistics.Win.UltraWinDock
         internal ControlPanesCollection(DockAreasCollection areas) { m_Areas = areas; }
         private IEnumerable<DockableControlPane> All => m_Areas.SelectMany(a => a.Panes.OfType<DockableControlPane>());
         public DockableControlPane this[string key] => All.FirstOrDefault(p => p.Key == key);
+        public DockableControlPane this[Control control] => All.FirstOrDefault(p => p.Control == control);
         public int Count => All.Count();
         public IEnumerator<DockableControlPane> GetEnumerator() => All.GetEnumerator();
         System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() => GetEnumerator();
@@ -162,6 +168,9 @@ namespace Infragistics.Win.UltraWinDock
         public WindowStyle WindowStyle { get; set; }
         public DragWindowStyle DragWindowStyle { get; set; }
         public bool ShowCloseButton { get; set; }
+        public bool ShowPinButton { get; set; }
+        public CaptionStyle CaptionStyle { get; set; }
+        public string SettingsKey { get; set; }
         public CaptionButtonAlignment CaptionButtonAlignment { get; set; }
         public bool SaveSettings { get; set; }
         public PaneSettings DefaultPaneSettings { get; } = new PaneSettings();
@@ -187,6 +196,27 @@ namespace Infragistics.Win.UltraWinDock
         public event BeforeDockChangeEventHandler BeforeDockChange;
         public event Infragistics.Win.PropertyChangedEventHandler PropertyChanged;
         public event PaneDisplayedEventHandler PaneDisplayed;
+
+        /// <summary>Docks the controls in one new area at the host's side, each control in a pane of its own.</summary>
+        public DockAreaPane DockControls(Control[] controls, DockedLocation location, ChildPaneStyle childPaneStyle)
+        {
+            var area = new DockAreaPane(location);
+            foreach (Control control in controls)
+            {
+                var pane = new DockableControlPane(Guid.NewGuid(), Guid.Empty, 0, area.Id, area.Panes.Count) { Control = control, Key = control.Name, DockAreaPane = area };
+                area.Panes.Add(pane);
+                switch (location)
+                {
+                    case DockedLocation.DockedLeft: control.Dock = DockStyle.Left; break;
+                    case DockedLocation.DockedRight: control.Dock = DockStyle.Right; break;
+                    case DockedLocation.DockedTop: control.Dock = DockStyle.Top; break;
+                    case DockedLocation.DockedBottom: control.Dock = DockStyle.Bottom; break;
+                }
+                if (HostControl != null && control.Parent != HostControl) HostControl.Controls.Add(control);
+            }
+            DockAreas.Add(area);
+            return area;
+        }
 
         public void PinAll()
         {

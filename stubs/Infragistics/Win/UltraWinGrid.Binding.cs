@@ -166,7 +166,8 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 if (children == null)
                     children = props.Cast<PropertyDescriptor>().Where(IsList)
-                        .Select(p => (BandBinding)new ListBinding(null, p, ListBindingHelper.GetListItemProperties(p.PropertyType.IsGenericType ? p.PropertyType.GetGenericArguments()[0] : typeof(object)), p.Name)).ToList();
+                        // The item type's own properties (Mono's ListBindingHelper, given a Type, answers with System.Type's).
+                        .Select(p => (BandBinding)new ListBinding(null, p, TypeDescriptor.GetProperties(p.PropertyType.IsGenericType ? p.PropertyType.GetGenericArguments()[0] : typeof(object)), p.Name)).ToList();
                 return children;
             }
         }

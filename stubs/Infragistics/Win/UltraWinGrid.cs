@@ -304,7 +304,7 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridColumn(string key, int visiblePosition) : this(null, key, null, false) { Header.VisiblePosition = visiblePosition; }
         /// <summary>A design-time column with its sort: (key, visible position, value list, sorted-columns index, sort indicator, hidden).</summary>
         public UltraGridColumn(string key, int visiblePosition, object valueList, int sortedIndex, SortIndicator sortIndicator, bool hidden)
-            : this(null, key, null, false) { Header.VisiblePosition = visiblePosition; ValueList = valueList as ValueList; SortIndicator = sortIndicator; Hidden = hidden; }
+            : this(null, key, null, false) { Header.VisiblePosition = visiblePosition; ValueList = valueList as IValueList; SortIndicator = sortIndicator; Hidden = hidden; }
         /// <summary>Hidden itself or through its band.</summary>
         public bool HiddenResolved => Hidden || (Band != null && Band.Hidden);
         public ColumnAutoSizeMode AutoSizeMode { get; set; }
@@ -337,7 +337,7 @@ namespace Infragistics.Win.UltraWinGrid
         public RowLayoutColumnInfo RowLayoutColumnInfo { get; } = new RowLayoutColumnInfo();
         public ColumnStyle Style { get; set; }
         public EmbeddableEditorBase Editor { get; set; }
-        public ValueList ValueList { get; set; }
+        public IValueList ValueList { get; set; }
         public string MaskInput { get; set; }
         public DefaultableBoolean AutoSizeEdit { get; set; }
         public DefaultableBoolean AllowGroupBy { get; set; }
@@ -384,6 +384,7 @@ namespace Infragistics.Win.UltraWinGrid
         public int IndexOf(UltraGridColumn column) => List.IndexOf(column);
         public UltraGridColumn Add(string key) { var c = new UltraGridColumn(band, key, typeof(object), false); List.Add(c); return c; }
         public UltraGridColumn Add(string key, string caption) { var c = Add(key); c.Header.Caption = caption; return c; }
+        public UltraGridColumn Insert(int index, string key) { var c = new UltraGridColumn(band, key, typeof(object), false); List.Insert(index, c); return c; }
         /// <summary>Design-time columns (UltraGridColumn), added unbound unless the band already has them.</summary>
         public void AddRange(object[] columns)
         {
@@ -780,6 +781,7 @@ namespace Infragistics.Win.UltraWinGrid
         internal CellsCollection(UltraGridRow row) { this.row = row; }
 
         public int Count => row.Band.Columns.Count;
+        public bool Exists(string key) => row.Band.Columns.Exists(key);
         public UltraGridCell this[int index] => this[row.Band.Columns[index]];
         public UltraGridCell this[string key] => this[row.Band.Columns[key]];
         public UltraGridCell this[UltraGridColumn column]

@@ -115,6 +115,8 @@ namespace Infragistics.Win.UltraWinTabControl
             return tab;
         }
         public UltraTab Add(string key) => Add(key, key);
+        /// <summary>Adds a tab made with its page.</summary>
+        public UltraTab Add(UltraTab tab) { AddRange(new[] { tab }); return tab; }
         /// <summary>Adds tabs made with their pages (the designer's way).</summary>
         public void AddRange(UltraTab[] tabs)
         {
@@ -172,6 +174,7 @@ namespace Infragistics.Win.UltraWinTabControl
         public Appearance TabListButtonAppearance { get; set; } = new Appearance();
         public Appearance ClientAreaAppearance { get; set; } = new Appearance();
         public Size ImageSize { get; set; } = new Size(16, 16);
+        public ImageList ImageList { get; set; }
         public DefaultableInteger InterTabSpacing { get; set; }
         public int MinTabWidth { get; set; }
         public int MaxVisibleTabRows { get; set; } = 1;

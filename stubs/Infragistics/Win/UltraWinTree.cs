@@ -42,6 +42,16 @@ namespace Infragistics.Win.UltraWinTree
             return node;
         }
 
+        /// <summary>Adds a node made beforehand, with the nodes under it.</summary>
+        public UltraTreeNode Add(UltraTreeNode node)
+        {
+            node.Parent = parent;
+            node.SetTree(parent != null ? parent.Tree : tree);
+            list.Add(node);
+            node.Tree?.Invalidate();
+            return node;
+        }
+
         public void Clear()
         {
             list.Clear();
@@ -60,7 +70,9 @@ namespace Infragistics.Win.UltraWinTree
         public UltraTreeNode this[int index] => list[index];
         internal void Add(UltraTreeNode node) { if (!list.Contains(node)) list.Add(node); }
         internal void Remove(UltraTreeNode node) => list.Remove(node);
-        internal void Clear() => list.Clear();
+        public void Clear() => list.Clear();
+        /// <summary>The selected nodes as an array.</summary>
+        public object[] All => list.Cast<object>().ToArray();
         public IEnumerator<UltraTreeNode> GetEnumerator() => list.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -71,6 +83,15 @@ namespace Infragistics.Win.UltraWinTree
         private bool expanded;
 
         public UltraTreeNode() { Nodes = new TreeNodesCollection(null, this); }
+
+        /// <summary>A node of the given key, which is its text too until a text is set.</summary>
+        public UltraTreeNode(string key) : this() { Key = key; Text = key; }
+
+        internal void SetTree(UltraTree tree)
+        {
+            Tree = tree;
+            foreach (var n in Nodes) n.SetTree(tree);
+        }
 
         internal UltraTree Tree { get; set; }
         public string Text { get; set; }
@@ -159,6 +180,20 @@ namespace Infragistics.Win.UltraWinTree
         public void EndInit() { }
 
         internal bool IsSelected(UltraTreeNode node) => SelectedNodes.Contains(node);
+
+        /// <summary>The node of the given key at any depth, or null.</summary>
+        public UltraTreeNode GetNodeByKey(string key) => Find(Nodes, key);
+
+        private static UltraTreeNode Find(TreeNodesCollection nodes, string key)
+        {
+            foreach (var n in nodes)
+            {
+                if (n.Key == key) return n;
+                var found = Find(n.Nodes, key);
+                if (found != null) return found;
+            }
+            return null;
+        }
 
         internal void Select(UltraTreeNode node, bool select)
         {
