@@ -7,7 +7,13 @@ namespace GalraNo.Hie.Gateway.Contracts
     public enum ServiceStatus
     {
         [EnumMember] Success,
-        [EnumMember] Error
+        [EnumMember] Error,
+
+        // Names that the gateway gives the same outcomes.
+        ApplicationError = Error,
+        Ok = Success,
+        Failed = Error,
+        Failure = Error
     }
 
     /// <summary>A gateway reply: its status and, where the call failed, the reason.</summary>
@@ -75,6 +81,9 @@ namespace GalraNo.Hie.Gateway.Contracts
     [DataContract]
     public class UserContextDto
     {
+        [DataMember]
+        public System.Guid CqmProviderId { get; set; }
+
         [DataMember]
         public string AppIdentifier { get; set; }
 

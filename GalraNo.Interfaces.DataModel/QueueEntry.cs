@@ -5,7 +5,7 @@ using GalraNo.Interfaces.Common;
 namespace GalraNo.Interfaces.DataModel
 {
     /// <summary>One message waiting in the interface queue (intrf_queue) for the agent it names.</summary>
-    public class QueueEntry : RowCommon
+    public class QueueEntry : RowCommon, IQueueEntry
     {
         public QueueEntry(SmartRow row, AgentInfo agentInfo)
             : base(agentInfo, row)

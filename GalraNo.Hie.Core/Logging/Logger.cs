@@ -17,6 +17,9 @@ namespace GalraNo.Hie.Core.Logging
     {
         Log4Net,
         LogWriter,
-        log4net = Log4Net
+        log4net = Log4Net,
+
+        // New value (no source gives one; only uniqueness matters): logging through the Symphonia log writers.
+        Symphonia = 2
     }
 }

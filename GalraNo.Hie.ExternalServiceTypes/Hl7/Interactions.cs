@@ -132,7 +132,7 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
     public enum EntityClassDevice { DEV }
     public enum ActClassControlAct { CACT }
     public enum x_ActMoodIntentEvent { EVN, INT }
-    public enum ParticipationTargetSubject { SBJ }
+    public enum ParticipationTargetSubject { SBJ, SUBJ }
     public enum RoleClassContact { CON }
     public enum AcknowledgementDetailType { Critical, NonCritical, Full }
     public partial class MCCI_MT000100UV01Device : IHl7Device

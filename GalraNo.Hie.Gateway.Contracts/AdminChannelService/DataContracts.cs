@@ -156,7 +156,7 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.HieConsentRule
 
 namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
 {
-    public enum HieRecipientTypeDto { Provider, FreeForm }
+    public enum HieRecipientTypeDto { Provider, FreeForm, Practice }
     public enum ReferralRecipientDirection { Inbound, Outbound }
     public partial class HieRecipientDto : IUserContextEnforceable
     {

@@ -6,11 +6,19 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
     /// The gateway's configuration as the admin channel carries it: its regional exchanges (RHIOs) and the XDS
     /// recipient settings.
     /// </summary>
-    public partial class HieConfiguration
+    public partial class HieConfiguration : IHieConfiguration
     {
         public List<Rhio> Rhios { get; set; }
 
         public XdsRecipient XdsRecipient { get; set; }
+
+        public AdminChannelService.DataContracts.Logger Logger { get; set; }
+
+        public InboundService InboundService { get; set; }
+
+        public string HieGatewayVersion { get; set; }
+
+        public string CodeBaseVersion { get; set; }
     }
 
     /// <summary>

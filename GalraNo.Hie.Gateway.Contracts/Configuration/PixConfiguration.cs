@@ -16,7 +16,13 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Pix
     public enum Hl7Version
     {
         V2,
-        V3
+        V3,
+
+        // Values the gateway names that no source gives; only their uniqueness matters.
+        Four,
+        Version2_4,
+        Version3,
+        v2005
     }
 
     /// <summary>The ADT event a patient registration sends.</summary>
@@ -25,7 +31,13 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Pix
         A28,
         A31,
         A04,
-        A08
+        A08,
+
+        // Values the gateway names that no source gives; only their uniqueness matters.
+        Admission,
+        BedTransfer,
+        AddPatientInformation,
+        NameOrIdentifierUpdate
     }
 
     public partial class PixV2

@@ -30,7 +30,11 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Xds
     public enum XdsMode
     {
         LocalCommunity,
-        CrossCommunity
+        CrossCommunity,
+
+        // Values the gateway names that no source gives; only their uniqueness matters.
+        CentralizedRepository,
+        SingleCommunity
     }
 
     public partial class PublishingRepository

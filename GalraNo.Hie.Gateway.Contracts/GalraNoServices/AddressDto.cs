@@ -7,6 +7,9 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
     public class AddressDto
     {
         [DataMember]
+        public string CountryCode { get; set; }
+
+        [DataMember]
         public string AddressLine1 { get; set; }
 
         [DataMember]

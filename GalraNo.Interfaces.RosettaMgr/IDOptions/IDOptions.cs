@@ -26,7 +26,11 @@ namespace GalraNo.Interfaces.RosettaMgr.IDOptions
         ExternalPatientId = ExternalID,
         PatientNumber = ChartNo,
         OtherIDNumber = OtherId,
-        NgExternalDb = OtherDBLocation
+        NgExternalDb = OtherDBLocation,
+
+        // Values the gateway names that no source gives; only their uniqueness matters.
+        LocalId = PersonID + 1,
+        ProviderId = PersonID + 2
     }
 
     /// <summary>

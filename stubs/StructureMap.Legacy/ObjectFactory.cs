@@ -4,7 +4,7 @@ using System;
 
 namespace StructureMap
 {
-    public static class ObjectFactory
+    public static partial class ObjectFactory
     {
         private static IContainer container = new Container();
 

@@ -10,7 +10,7 @@ using System.Windows.Forms;
 namespace TXTextControl
 {
     public enum EditMode { Edit = 0, ReadAndSelect = 1, ReadOnly = 2 }
-    public enum StringStreamType { RichTextFormat = 5, PlainText = 1 }
+    public enum StringStreamType { RichTextFormat = 5, PlainText = 1, HTMLFormat = 6 }
     public enum ImageSaveMode { SaveAsData = 0, SaveAsFileReference = 1, ExcludeImageFromStream = 2 }
     public enum ImageInsertionMode { AsCharacter = 0, DisplaceText = 1, AboveTheText = 2, BelowTheText = 3 }
     public enum InsertionMode { Insert = 0, Overwrite = 1 }

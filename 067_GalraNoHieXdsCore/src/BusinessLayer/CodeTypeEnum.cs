@@ -15,6 +15,9 @@ namespace GalraNo.Hie.Xds.Core.BusinessLayer
         EventCodeList,
         CodeList,
         TypeCode,
-        AssociationDocument
+        AssociationDocument,
+
+        // Values the gateway names that no source gives; only their uniqueness matters.
+        HealthCareFacilityTypeCode
     }
 }

@@ -11,6 +11,12 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
         ReplaceTransform,
         SnapShot,
         HasMember,
-        UpdateStatus
+        UpdateStatus,
+
+        // Values the gateway names that no source gives; only their uniqueness matters.
+        Appends,
+        Transforms,
+        Replaces,
+        Merge
     }
 }

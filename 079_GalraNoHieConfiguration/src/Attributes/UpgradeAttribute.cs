@@ -69,6 +69,61 @@ namespace GalraNo.Hie.Configuration.Attributes
         /// This property tells the upgrade framework when to execute the upgrade unit.
         /// If an Agents Config file has a version equal to the PriorVersionForUnit then it is loaded.
         /// </summary>
+        /// <summary>The form that names each version by a property.</summary>
+        public UpgradeAttribute()
+        {
+            CurrentCodeBaseVersionForUnit = new Version();
+            PriorCodeBaseVersionForUnit = new Version();
+        }
+
+        public string OldImplementationVersion
+        {
+            get { return PriorCodeBaseVersionForUnit.ToString(); }
+            set { PriorCodeBaseVersionForUnit = new Version(value); }
+        }
+
+        public double OldConfigurationVersion
+        {
+            get { return PriorVersionForUnit; }
+            set { PriorVersionForUnit = value; }
+        }
+
+        public string NewImplementationVersion
+        {
+            get { return CurrentCodeBaseVersionForUnit.ToString(); }
+            set { CurrentCodeBaseVersionForUnit = new Version(value); }
+        }
+
+        public double NewConfigurationVersion
+        {
+            get { return CurrentVersionForUnit; }
+            set { CurrentVersionForUnit = value; }
+        }
+
+        public string FromVersion
+        {
+            get { return OldImplementationVersion; }
+            set { OldImplementationVersion = value; }
+        }
+
+        public double MinorFromVersion
+        {
+            get { return OldConfigurationVersion; }
+            set { OldConfigurationVersion = value; }
+        }
+
+        public string ToVersion
+        {
+            get { return NewImplementationVersion; }
+            set { NewImplementationVersion = value; }
+        }
+
+        public double MinorToVersion
+        {
+            get { return NewConfigurationVersion; }
+            set { NewConfigurationVersion = value; }
+        }
+
         public double CurrentVersionForUnit { get; private set; }
 
         /// <summary>

@@ -19,6 +19,13 @@ namespace GalraNo.Hie.Configuration.ConfigSections
     [EnumMember]
     FifteenDays,
     [EnumMember]
-    ThirtyDays
+    ThirtyDays,
+
+    // Names that the gateway gives the same lengths (1, 5, 10, 15 and 30 days).
+    Day = OneDay,
+    Week = FiveDays,
+    Fortnite = TenDays,
+    Month = FifteenDays,
+    Mid_Year = ThirtyDays
   }
 }

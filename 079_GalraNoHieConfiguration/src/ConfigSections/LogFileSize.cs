@@ -21,6 +21,13 @@ namespace GalraNo.Hie.Configuration.ConfigSections
     Twenty,
     [EnumMember]
     [Description("50 MB")]
-    Fifty
-  }
+    Fifty,
+
+        // Values the gateway names that no source gives; only their uniqueness matters.
+        _2MB,
+        _5MB,
+        _10MB,
+        _20MB,
+        _50MB
+    }
 }

@@ -44,7 +44,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel
     using GalraNo.Hie.Gateway.AdminChannel.AutoCcdImport;
 
 	[LoggableBehavior(HieGatewayInstanceNames.InstanceName, LogFramework.Symphonia)]
-    public class HieGatewayConfiguration : HieGatewayEnvDescriptor, IHieGatewayConfiguration
+    public partial class HieGatewayConfiguration : HieGatewayEnvDescriptor, IHieGatewayConfiguration
     {
         private const string ServiceLogFileName = "HIEGateway.svclog";
 

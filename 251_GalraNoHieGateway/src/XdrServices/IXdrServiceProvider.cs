@@ -19,11 +19,11 @@ namespace GalraNo.Hie.Gateway.XdrServices
         /// Stores one document with its submission set ids, direct message details and source, and
         /// returns whether it was stored.
         /// </summary>
-        bool StoreHieDocument(DocumentBo documentBo, Guid galraNoPersonId, int externalSystemId, WorkflowNotificationDto workflowNotification, string submissionSetUniqueId, string submissionSetUuid, string directSubject, string directFromAddress, HieDocumentSource sourceType, string practiceId);
+        bool StoreHieDocument(DocumentBo documentBo, Guid galraNoPersonId, int externalSystemId, WorkflowNotificationDto workflowNotification, string submissionSetUniqueId, string submissionSetUuid, string directSubject, string directFromAddress, Contracts.GalraNoServices.DataContracts.HieDocumentSource sourceType, string practiceId);
         /// <summary>
         /// Stores a whole submission set for a person and returns whether it was stored.
         /// </summary>
-        bool StoreHieSubmissionSet(SubmissionSetBo submissionSetBo, Guid galraNoPersonId, int externalSystemId, WorkflowNotificationDto workflowNotification, HieDocumentSource sourceType);
+        bool StoreHieSubmissionSet(SubmissionSetBo submissionSetBo, Guid galraNoPersonId, int externalSystemId, WorkflowNotificationDto workflowNotification, Contracts.GalraNoServices.DataContracts.HieDocumentSource sourceType);
         List<DocumentBo> RetrieveOnDemandDocument(string[] uniqueIds);        
         UserContextBo UserContextBo { get; set; }
         void AuditProvideAndRegister(bool success, SubmissionSetBo submissionSetBo);

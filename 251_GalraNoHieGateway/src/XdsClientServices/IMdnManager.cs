@@ -17,6 +17,6 @@ namespace GalraNo.Hie.Gateway.XdsClientServices
         /// The action delegate performs the call, and the MDN settings, recipient and referral id
         /// drive the tracking.
         /// </summary>
-        TResponse Invoke(IRequestChannel channel, TRequest request, Func<TRequest,TResponse> action, ICoreLogger logger, Mdn mdnConfig, UserContextBo userContext, string msgTo, Guid referralId);
+        TResponse Invoke(IRequestChannel channel, TRequest request, Func<TRequest,TResponse> action, ICoreLogger logger, Contracts.Configuration.Xds.Mdn mdnConfig, UserContextBo userContext, string msgTo, Guid referralId);
     }
 }

@@ -13,6 +13,6 @@ namespace GalraNo.Hie.Gateway.XdsClientServices
         /// <summary>
         /// Adds a queue entry for the sequence; terminateSequence defaults to true.
         /// </summary>
-        void AddQueueEntry(string externalSeqId, Mdn mdnConfig, ICoreLogger logger, UserContextBo userContextBo, string msgTo, Guid referralId, bool terminateSequence = true);
+        void AddQueueEntry(string externalSeqId, Contracts.Configuration.Xds.Mdn mdnConfig, ICoreLogger logger, UserContextBo userContextBo, string msgTo, Guid referralId, bool terminateSequence = true);
     }
 }

@@ -42,7 +42,7 @@ namespace GalraNo.Hie.Gateway.XdsClientServices
         /// only after the action returns; if the action throws, no entry is queued.
         /// </summary>
         public TResponse Invoke(IRequestChannel channel, TRequest request, Func<TRequest, TResponse> action,
-                                ICoreLogger logger, Mdn mdnConfig, UserContextBo userContext, string msgTo,
+                                ICoreLogger logger, Contracts.Configuration.Xds.Mdn mdnConfig, UserContextBo userContext, string msgTo,
                                 Guid referralId)
         {
             logger.Trace("Creating Sequence for MDN");
@@ -76,7 +76,7 @@ namespace GalraNo.Hie.Gateway.XdsClientServices
         /// Sends a WS-ReliableMessaging CreateSequence and returns the sequence Identifier from the
         /// reply, or an empty string on a fault.
         /// </summary>
-        private string CreteSequence(IRequestChannel channel, Mdn mdnConfig, ICoreLogger logger)
+        private string CreteSequence(IRequestChannel channel, Contracts.Configuration.Xds.Mdn mdnConfig, ICoreLogger logger)
         {
             Message createSeqMessage =
                 Message.CreateMessage(MessageVersion.Default, "http://docs.oasis-open.org/ws-rx/wsrm/200702/CreateSequence",

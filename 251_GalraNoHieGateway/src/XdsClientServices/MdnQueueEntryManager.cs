@@ -38,7 +38,7 @@ namespace GalraNo.Hie.Gateway.XdsClientServices
         /// "true" or "false".
         /// </summary>
         public void AddQueueEntry(string externalSeqId,
-                                  Mdn mdnConfig,
+                                  Contracts.Configuration.Xds.Mdn mdnConfig,
                                   ICoreLogger logger,
                                   UserContextBo userContextBo,
                                   string msgTo,

@@ -8,6 +8,7 @@ using GalraNo.Hie.Gateway.Db;
 using GalraNo.Hie.Gateway.Db.ReferralRecipient;
 using GalraNo.Hie.Gateway.Db.Util;
 using GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient;
+using GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts;
 
 namespace GalraNo.Hie.Gateway.AdminChannel.ReferralDao
 {
@@ -15,7 +16,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel.ReferralDao
     /// Data access for the admin channel's referral recipients. Every method opens and disposes its
     /// own data context, so no entity or change tracking carries over from one call to the next.
     /// </summary>
-    public class ReferralRecipientServiceDao : IReferralRecipientDao
+    public partial class ReferralRecipientServiceDao : IReferralRecipientDao
     {
         private readonly string connectionString;
 

@@ -15,7 +15,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel.XdsCode
     /// stored connection string and disposes it before returning, so no tracked entity outlives a
     /// call.
     /// </summary>
-    public class AffinityDomainCodeDao : IAffinityDomainCodeDao
+    public partial class AffinityDomainCodeDao : IAffinityDomainCodeDao
     {
         private readonly string connString;
         public AffinityDomainCodeDao(string connString)

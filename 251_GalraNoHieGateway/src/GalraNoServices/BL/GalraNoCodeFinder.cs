@@ -46,7 +46,7 @@ namespace GalraNo.Hie.Gateway.GalraNoServices.BL
             this.dbConfig = dbConfig;
         }
 
-        public CodingSystemCode FindCode(string galraNoCode, CrossReferenceManager.CrossReferenceType crossReferenceType)
+        public CodingSystemCode FindCode(string galraNoCode, Interfaces.Common.CrossReferenceManager.CrossReferenceType crossReferenceType)
         {
             // Must run before the try so that a failure while building the agent skips the
             // teardown; TearDownAgentInfo copes with a null agent either way.

@@ -16,7 +16,7 @@ namespace GalraNo.Hie.Gateway.GalraNoServices.Dao
     /// <summary>
     ///     Wraps the Linq 2 Sql calls to the GalraNo Database.
     /// </summary>
-    public class GalraNoServiceDao : IGalraNoServiceDao
+    public partial class GalraNoServiceDao : IGalraNoServiceDao
     {
         #region member fields
 

@@ -19,7 +19,7 @@ using GalraNo.Hie.Gateway.PatientServices.Dao;
 using GalraNo.Hie.Gateway.Saml;
 using GalraNo.Hie.Gateway.Contracts.AuditService.ServiceContracts;
 
-using Messages = GalraNo.Hie.Gateway.PatientServices.BusinessObjects.Messages;
+using Messages = GalraNo.Hie.Gateway.PatientServices.Messages;
 using GalraNo.Core.Logging;
 using GalraNo.Hie.ExternalServiceTypes.Hl7;
 

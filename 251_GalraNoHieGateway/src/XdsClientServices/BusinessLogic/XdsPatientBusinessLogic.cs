@@ -89,7 +89,7 @@ namespace GalraNo.Hie.Gateway.XdsClientServices.BusinessLogic
         /// index. domainPatientId is always assigned from the index id, even when they differ. If
         /// the patient is missing from the index, this can create it there as a side effect.
         /// </summary>
-        public bool MatchExternalIdFromPix(BusinessObjects.UserContextBo userContext, out Contracts.DomainPatientId domainPatientId)
+        public bool MatchExternalIdFromPix(Gateway.BusinessObjects.UserContextBo userContext, out Contracts.DomainPatientId domainPatientId)
         {
             // ExternalSystemId must parse as an int. Otherwise Convert.ToInt32 throws before the
             // index is queried.
@@ -104,7 +104,7 @@ namespace GalraNo.Hie.Gateway.XdsClientServices.BusinessLogic
         /// Looks the patient up in the index by internal person number. If no result carries an
         /// external id, the patient is created in the index and that new id is returned.
         /// </summary>
-        public string GetPatientIdentifierFromPix(BusinessObjects.UserContextBo userContextBo)
+        public string GetPatientIdentifierFromPix(Gateway.BusinessObjects.UserContextBo userContextBo)
         {
             var findPatientResult = PatientService.FindPatient(new Contracts.PatientServices.DataContracts.FindPatientRequest
             {
@@ -139,7 +139,7 @@ namespace GalraNo.Hie.Gateway.XdsClientServices.BusinessLogic
         /// other format makes ParseExact throw. Returns null when the service succeeds but returns
         /// no patient.
         /// </summary>
-        public string CreateAndGetPatient(BusinessObjects.UserContextBo userContextBo)
+        public string CreateAndGetPatient(Gateway.BusinessObjects.UserContextBo userContextBo)
         {
             var person = dao.GetPerson(userContextBo.PersonId);
             var tasRs = PatientService.CreateAndGetPatient(

@@ -17,7 +17,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
 
     using ActivityIndicator = GalraNo.Hie.Configuration.ActivityIndicator;
 
-    [Upgrade(fromVersion: "5.6.6", fromBuild: 0.91, toVersion: "5.6.6", toBuild: 0.92, Description = "Generating Hie Agents file")]
+    [Upgrade("5.6.6", 0.91, "5.6.6", 0.92, Description = "Generating Hie Agents file")]
     public class UpgradeUnit015_5_6_6 : BaseUpgradeUnit
     {
         private const string AgentsFileName = "HieAgents.xml";
@@ -233,7 +233,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
         }
     }
 
-    [Upgrade(fromVersion: "5.6.6", fromBuild: 0.92, toVersion: "5.6.6", toBuild: 0.93, Description = "Adding default ClassCodeSet to Terminologies of the GalraNo Service")]
+    [Upgrade("5.6.6", 0.92, "5.6.6", 0.93, Description = "Adding default ClassCodeSet to Terminologies of the GalraNo Service")]
     public class UpgradeUnit016 : BaseUpgradeUnit
     {
         public override List<UpgradeActivity> ExecuteInternal(List<DocumentWithMetadata> configDocuments, IProgressReporter progressReporter)
@@ -281,7 +281,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
         }
     }
 
-    [Upgrade(fromVersion: "5.6.6", fromBuild: 0.93, toVersion: "5.6.6", toBuild: 0.94, Description = "Added Last Touched to the web.config")]
+    [Upgrade("5.6.6", 0.93, "5.6.6", 0.94, Description = "Added Last Touched to the web.config")]
     public class UpgradeUnit017 : BaseUpgradeUnit
     {
         public override List<UpgradeActivity> ExecuteInternal(List<DocumentWithMetadata> documents, IProgressReporter progressReporter)
@@ -306,7 +306,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
         }
     }
 
-    [Upgrade(fromVersion: "5.6.6", fromBuild: 0.95, toVersion: "5.6.6", toBuild: 0.96, Description = "Added AdminChannel Service")]
+    [Upgrade("5.6.6", 0.95, "5.6.6", 0.96, Description = "Added AdminChannel Service")]
     public class UpgradeUnit019 : BaseUpgradeUnit
     {
         public override List<UpgradeActivity> ExecuteInternal(List<DocumentWithMetadata> documents, IProgressReporter progressReporter)
@@ -377,7 +377,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
         }
     }
 
-    [Upgrade(fromVersion: "5.7.1", fromBuild: 0.99, toVersion: "5.7.1", toBuild: 1.0, id: "6B0FC2D4-E5B8-405e-8ABD-4FC8FB435E64", Description = "Adding SkipConfiguration option to Audit, Content, Pix, Xds, GalraNo Service.")]
+    [Upgrade("5.7.1", 0.99, "5.7.1", 1.0, "6B0FC2D4-E5B8-405e-8ABD-4FC8FB435E64", Description = "Adding SkipConfiguration option to Audit, Content, Pix, Xds, GalraNo Service.")]
     public class UpgradeUnit023 : GalraNo.Hie.Gateway.Configuration.UpgradeUnits.Shared.SkipConfiguration
     {
         /// <summary>
@@ -396,7 +396,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
         }
     }
 
-    [Upgrade(fromVersion: "5.7.2", fromBuild: 1.06, toVersion: "5.7.2", toBuild: 1.07, Description = "Adding Xds Service endpoint to web configuration file")]
+    [Upgrade("5.7.2", 1.06, "5.7.2", 1.07, Description = "Adding Xds Service endpoint to web configuration file")]
     public class UpgradeUnit030 : BaseUpgradeUnit
     {
         public override List<UpgradeActivity> ExecuteInternal(List<DocumentWithMetadata> configDocuments, IProgressReporter progressReporter)
@@ -439,7 +439,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
         }
     }
 
-    [Upgrade(fromVersion: "5.7.2", fromBuild: 1.07, toVersion: "5.7.2", toBuild: 1.08, Description = "Restructuring SAML User Category Assertion.")]
+    [Upgrade("5.7.2", 1.07, "5.7.2", 1.08, Description = "Restructuring SAML User Category Assertion.")]
     public class UpgradeUnit031 : BaseUpgradeUnit
     {
         public override List<UpgradeActivity> ExecuteInternal(List<DocumentWithMetadata> configDocuments, IProgressReporter progressReporter)

@@ -15,9 +15,9 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v58
 	/// MirthProxy service and its client endpoint.
 	/// </summary>
 	[UpgradeAttribute(
-		fromVersion: "5.8.1", fromUpgradeUnitSequence: 1.28,
-		toVersion: "5.8.2", toUpgradeUnitSequence: 1.29,
-		unitId: "030220F5-9E88-4DEB-A972-03691A0A9DBD",
+		"5.8.1", 1.28,
+		"5.8.2", 1.29,
+		"030220F5-9E88-4DEB-A972-03691A0A9DBD",
 		Description = "Adding MirthProxy Service 5.8.2")]
 	public class UpgradeUnit050 : BaseUpgradeUnit
 	{

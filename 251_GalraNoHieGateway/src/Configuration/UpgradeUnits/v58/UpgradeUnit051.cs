@@ -12,9 +12,9 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v58
     /// <summary>
     /// Stays on 5.8.2 and only advances the sequence from 1.29 to 1.30.
     /// </summary>
-    [UpgradeAttribute(fromVersion: "5.8.2", fromUpgradeUnitSequence: 1.29,
-	    toVersion: "5.8.2", toUpgradeUnitSequence: 1.30,
-        unitId: "55A6CBA3-7BD7-479F-9A72-C37F4C0A5278",
+    [UpgradeAttribute("5.8.2", 1.29,
+	    "5.8.2", 1.30,
+        "55A6CBA3-7BD7-479F-9A72-C37F4C0A5278",
 	    Description = "Adding Sequence Acknowledgment receiving service")]
     public class UpgradeUnit051 : BaseUpgradeUnit
     {

@@ -13,9 +13,9 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v58
 	/// Runs against the HieAdministration web.config, not the gateway config.
 	/// </summary>
 	[UpgradeAttribute(
-		fromVersion: "5.8.2", fromUpgradeUnitSequence: 1.30,
-		toVersion: "5.8.2", toUpgradeUnitSequence: 1.31,
-		unitId: "3418E424-5C5D-4347-B3D4-E3D30051F47B",
+		"5.8.2", 1.30,
+		"5.8.2", 1.31,
+		"3418E424-5C5D-4347-B3D4-E3D30051F47B",
 		Description = "Adding httpRuntime key to HieAdministration web.config")]
 	public class UpgradeUnit052 : BaseUpgradeUnit
 	{

@@ -14,9 +14,9 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v58
 	/// Edits the global configuration, once per Rhio Xds section.
 	/// </summary>
 	[UpgradeAttribute(
-		fromVersion: "5.8.2", fromUpgradeUnitSequence: 1.31,
-		toVersion: "5.8.2", toUpgradeUnitSequence: 1.32,
-		unitId: "5418E424-5C5D-4347-B3D4-E3D30051F47B",
+		"5.8.2", 1.31,
+		"5.8.2", 1.32,
+		"5418E424-5C5D-4347-B3D4-E3D30051F47B",
 		Description = "Adding style sheet flag to Rhio")]
 	public class UpgradeUnit053 : BaseUpgradeUnit
 	{

@@ -11,9 +11,9 @@ using GalraNo.Hie.Configuration.Versioning;
 namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v58
 {
     [UpgradeAttribute(
-        fromVersion: "5.8.2", fromUpgradeUnitSequence: 1.32,
-        toVersion: "5.8.2", toUpgradeUnitSequence: 1.33,
-        unitId: "4248E314-5C5D-4347-B3D4-E3D30051F47B",
+        "5.8.2", 1.32,
+        "5.8.2", 1.33,
+        "4248E314-5C5D-4347-B3D4-E3D30051F47B",
         Description = "Enabling Advance Audit By Default")]
     public class UpgradeUnit054 : BaseUpgradeUnit
     {

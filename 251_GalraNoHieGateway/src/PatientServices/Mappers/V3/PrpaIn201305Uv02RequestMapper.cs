@@ -8,7 +8,7 @@ using GalraNo.Hie.ExternalServiceTypes;
 using GalraNo.Hie.ExternalServiceTypes.Hl7;
 using GalraNo.Hie.Gateway.Contracts.Configuration.Pix;
 using GalraNo.Hie.Gateway.PatientServices.BusinessObjects;
-using ADMapper=GalraNo.Hie.Gateway.PatientServices.Mappers.V3.AD.ADMapper;
+using ADMapper=GalraNo.Hie.Gateway.PatientServices.Mappers.V3.ADMapper;
 
 namespace GalraNo.Hie.Gateway.PatientServices.Mappers.V3
 {

@@ -1,0 +1,18 @@
+using System;
+using System.Collections.Generic;
+using System.Runtime.Serialization;
+
+namespace GalraNo.Hie.Gateway.Db.HieConsentRule
+{
+    public class HieConsent
+    {
+    }
+
+    public class HieConsentRuleDetail
+    {
+        public int RuleId { get; set; }
+        public int ModifiedBy { get; set; }
+        public int CreatedBy { get; set; }
+    }
+
+}

@@ -1,0 +1,6 @@
+namespace GalraNo.Hie.Core.Wcf
+{
+    public interface IRhioResolver
+    {
+    }
+}

@@ -1,0 +1,55 @@
+using GalraNo.Hie.Gateway.Contracts;
+using System;
+using System.Collections.Generic;
+using System.Runtime.Serialization;
+
+namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
+{
+    public class AdvancedAuditRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public string Message { get; set; }
+    }
+
+    public class EnterprisePrefRequest
+    {
+    }
+
+    public class EnterprisePrefResponse : MessageResponse<ServiceStatus>
+    {
+        public EnterprisePrefResponse()
+        {
+        }
+        public EnterprisePrefResponse(ServiceStatus status)
+            : base(status)
+        {
+        }
+        public EnterprisePrefResponse(ServiceStatus status, string message)
+            : base(status, message)
+        {
+        }
+    }
+
+    public class GetCertificateResponse : MessageResponse<ServiceStatus>
+    {
+        public GetCertificateResponse()
+        {
+        }
+        public GetCertificateResponse(ServiceStatus status)
+            : base(status)
+        {
+        }
+        public GetCertificateResponse(ServiceStatus status, string message)
+            : base(status, message)
+        {
+        }
+        public string CertificateName { get; set; }
+    }
+
+    public class UserPermissionRequest : IUserContextEnforceable
+    {
+        public UserContextDto UserContext { get; set; }
+        public long PermissionPosition { get; set; }
+    }
+
+}

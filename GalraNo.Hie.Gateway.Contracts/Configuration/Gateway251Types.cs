@@ -1,0 +1,63 @@
+using System;
+using System.Collections.Generic;
+using System.Runtime.Serialization;
+
+namespace GalraNo.Hie.Gateway.Contracts.Configuration
+{
+    /// <summary>A configuration section together with the logger that a mapping writes to.</summary>
+    public class ConfigLoggerComposite<T>
+    {
+        public ConfigLoggerComposite(T config, GalraNo.Core.Logging.ICoreLogger logger)
+        {
+            Config = config;
+            Logger = logger;
+        }
+        public T Config { get; private set; }
+        public GalraNo.Core.Logging.ICoreLogger Logger { get; private set; }
+    }
+
+    /// <summary>The gateway's configuration (hieConfig.xml) as its services read it.</summary>
+    public interface IHieConfiguration
+    {
+        List<Rhio> Rhios { get; set; }
+
+        AdminChannelService.DataContracts.Logger Logger { get; set; }
+
+        InboundService InboundService { get; set; }
+
+        string HieGatewayVersion { get; set; }
+
+        string CodeBaseVersion { get; set; }
+    }
+
+    /// <summary>The services that the gateway offers other systems (PDQ supplier, XDR recipient) and the user they act as.</summary>
+    public class InboundService
+    {
+        public int UserId { get; set; }
+        public PdqSupplier PdqSupplier { get; set; }
+        public XdsRecipient XdsRecipient { get; set; }
+        public InboundServiceInfrastructure InboundServiceInfrastructure { get; set; }
+    }
+
+    public class InboundServiceInfrastructure
+    {
+    }
+
+    public class PdqSupplier
+    {
+        public bool UseAudit { get; set; }
+    }
+
+}
+
+namespace GalraNo.Hie.Gateway.Contracts.Configuration.Xds
+{
+    public partial class Xds
+    {
+        public Mdn Mdn { get; set; }
+    }
+
+    public partial class Mdn
+    {
+    }
+}

@@ -1,0 +1,88 @@
+using System;
+using System.Collections.Generic;
+using System.Runtime.Serialization;
+
+namespace GalraNo.Interfaces.TransportLayer
+{
+    public class ConnectEventArgs
+    {
+    }
+
+    public interface ITransportFactory
+    {
+    }
+
+    /// <summary>A transport that also carries the registration of an on-demand document.</summary>
+    public interface ITransportForDocumentRegistration : ITransportProvider
+    {
+        GalraNo.Interfaces.BusinessLogicLayer.HieOnDemandDocumentRegistrationBo HieOnDemandDocumentRegistration { get; }
+
+        void Send(GalraNo.Interfaces.BusinessLogicLayer.HieOnDemandDocumentRegistrationBo hieOnDemandDocumentRegistrationBo);
+    }
+
+    /// <summary>An agent's transport: raises OnReceive with each message it receives; sends, commits and is started and stopped.</summary>
+    public interface ITransportProvider : IDisposable
+    {
+        event EventHandler<ConnectEventArgs> OnConnect;
+
+        event EventHandler<ConnectEventArgs> OnDisconnect;
+
+        event EventHandler<ProviderEventArgs> OnReceive;
+
+        bool SupportsAck { get; }
+
+        void Commit();
+
+        string Receive();
+
+        void Send(string message);
+
+        void Start();
+
+        void Stop();
+    }
+
+    public class MessageParsedEventArgs
+    {
+    }
+
+    public class ProviderEventArgs : EventArgs
+    {
+        public ProviderEventArgs(string message, string extraInfo)
+        {
+            this.message = message;
+            this.extraInfo = extraInfo;
+        }
+
+        public string message;
+
+        public string extraInfo;
+    }
+
+    /// <summary>What a transport provider is made from: its kind, where it connects and how it secures the connection.</summary>
+    public class TransportProviderDto
+    {
+        public TransportProviderDto(TransportType transportType)
+        {
+            TransportType = transportType;
+        }
+
+        public TransportType TransportType { get; private set; }
+        public string IpAddress { get; set; }
+        public int Port { get; set; }
+        public bool IsSecure { get; set; }
+        public int ConnectionTimeout { get; set; }
+        public string LoggerName { get; set; }
+        public string PrivateCertificateThumbPrint { get; set; }
+        public bool VerifyRemoteCertificate { get; set; }
+        public string CertificateHost { get; set; }
+        public string IssuerName { get; set; }
+        public string Thumbprint { get; set; }
+        public bool BypassThumbprintValidation { get; set; }
+    }
+
+    public enum TransportType
+    {
+    }
+
+}
