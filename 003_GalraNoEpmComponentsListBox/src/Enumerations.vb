@@ -36,6 +36,8 @@ Public Enum AlignConstants
     flexAlignLeftTop = Left
     ftlftText = Left
     SS_CELL_ALIGN_RIGHT_VCENTER = Right
+    ' Another version's name (010 ReportDesigner).
+    LeftJustify = Left
 End Enum
 
 ''' <summary>
@@ -108,6 +110,16 @@ End Enum
 Public Enum HitTestConstants
     ssHitCellContent = ListBoxAreaType.constColumn
     ssHitCol = ListBoxAreaType.constText
+End Enum
+
+''' <summary>
+''' Another version's names (010 ReportDesigner) for the areas ItemClick reports: a column's header, a
+''' cell's picture and a cell's text.
+''' </summary>
+Public Enum Area
+    ngArMSHierarchyCell = ListBoxAreaType.constColumn
+    ngArMSHierarchyCellPicture = ListBoxAreaType.constCellGraphic
+    ngArCellText = ListBoxAreaType.constCellText
 End Enum
 
 ''' <summary>
@@ -237,6 +249,11 @@ Public Enum ListBoxSort
     lbsAscending = sortAscending
     mmSortStringAscending = sortAscending
     mmSortStringDescending = sortDescending
+    ' Another version's names (010 ReportDesigner).
+    ngListBoxSortAscending = sortAscending
+    ngListBoxSortDescending = sortDescending
+    lbSortAscending = sortAscending
+    lbSortDescending = sortDescending
 End Enum
 
 Public Enum ListboxNoFocusStyle

@@ -332,7 +332,7 @@ Module modDesigner
 
                 ' The search resumes after the inserted text, so a NewNeedle containing Needle is
                 ' not replaced again; "aa" with "a" to "aa" gives "aaaa" and terminates.
-                lPosition = InStr(lPosition + Len(NewNeedle), Haystack, Needle)
+                lPosition = InStr(CInt(lPosition + Len(NewNeedle)), Haystack, Needle)
             Loop
 
             ReplaceAllOnce = Haystack
@@ -348,6 +348,13 @@ Module modDesigner
         Else
             StringIsNothing = False
         End If
+    End Function
+
+    ''' <summary>
+    ''' The window data of oForm (SydeNia.ValueAction): nothing else is kept of a window.
+    ''' </summary>
+    Friend Function GetMatchingWindowData(ByVal oForm As Form) As NGEPMWindows
+        Return New NGEPMWindows With {.Window = oForm}
     End Function
 
 End Module

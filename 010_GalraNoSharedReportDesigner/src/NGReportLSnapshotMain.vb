@@ -147,7 +147,7 @@ Public Class NGReportLSnapshotMain
         '*****************************************************
         Dim bIsSummaryReport As Boolean
 
-        Dim frm1 As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlaybook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim frm1 As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlaybook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         bIsSummaryReport = False
 

@@ -82,13 +82,13 @@ Partial Friend Class frmRptList
                 ' inclusive. Both bounds end as yyyymmdd.
                 sFrom = VB6.Format(sFrom, "####/##/##")
                 sFrom = VB6.Format(sFrom, "mm/dd/yyyy")
-                sThru = VB6.Format(DateAdd(DateInterval.Day, 6, sFrom), "yyyymmdd")
+                sThru = VB6.Format(DateAdd(DateInterval.Day, 6, CDate(sFrom)), "yyyymmdd")
                 sFrom = VB6.Format(sFrom, "yyyymmdd")
             Case 4 'LW
                 sFrom = MMGetFormattedDate(7, "w", 0, False, False)
                 sFrom = VB6.Format(sFrom, "####/##/##")
                 sFrom = VB6.Format(sFrom, "mm/dd/yyyy")
-                sThru = VB6.Format(DateAdd(DateInterval.Day, 6, sFrom), "yyyymmdd")
+                sThru = VB6.Format(DateAdd(DateInterval.Day, 6, CDate(sFrom)), "yyyymmdd")
                 sFrom = VB6.Format(sFrom, "yyyymmdd")
             Case 13 'QT.1
                 sFrom = MMGetFormattedDate(4, vbNullString, 0, False, False)
@@ -115,7 +115,7 @@ Partial Friend Class frmRptList
                 sFrom = MMGetFormattedDate(8, "w", 0, False, True)
                 ' sFrom must be readable as a date here. Both bounds are converted to yyyymmdd
                 ' only after the 6-day span is added.
-                sThru = VB6.Format(DateAdd(DateInterval.Day, 6, sFrom), "mm/dd/yyyy")
+                sThru = VB6.Format(DateAdd(DateInterval.Day, 6, CDate(sFrom)), "mm/dd/yyyy")
                 sFrom = VB6.Format(sFrom, "yyyymmdd")
                 sThru = VB6.Format(sThru, "yyyymmdd")
             Case 24
@@ -195,9 +195,9 @@ Partial Friend Class frmRptList
             ' 1.9 < 2.0. When those are equal, the last character's code decides: "2.1a" vs "2.1b"
             ' is out of date.
             If Not currentVersionNumber = savedVersionNumber And Not currentVersionNumber = Nothing And Not savedVersionNumber = Nothing Then
-                If Val(Left(currentVersionNumber, 3)) < Val(Left(savedVersionNumber, 3)) Then
+                If Val(Strings.Left(currentVersionNumber, 3)) < Val(Strings.Left(savedVersionNumber, 3)) Then
                     bReportOutOfDate = True
-                ElseIf (Val(Left(currentVersionNumber, 3)) = Val(Left(savedVersionNumber, 3)) And Asc(Right(currentVersionNumber, 1)) < Asc(Right(savedVersionNumber, 1))) Then
+                ElseIf (Val(Strings.Left(currentVersionNumber, 3)) = Val(Strings.Left(savedVersionNumber, 3)) And Asc(Strings.Right(currentVersionNumber, 1)) < Asc(Strings.Right(savedVersionNumber, 1))) Then
                     bReportOutOfDate = True
                 End If
             End If

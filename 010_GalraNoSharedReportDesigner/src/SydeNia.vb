@@ -981,4 +981,23 @@ Public Class SydeNia
         ngReportDesignerShowMemorizedEMRFromEPMServer = 11
         ngReportDesignerShowMyDailyCharges = 12
     End Enum
+    ' Another version's names of the designer's codes (declared by no part). The temp table types are 134
+    ' ReportTempTbls; the three report types have no source and take unused Byte values (only uniqueness
+    ' matters).
+    Public Enum NGEPMFilterType As Byte
+        ngefLocation = Global.GalraNo.Epm.Components.Reports.Misc.ReportTempTbls.mmLocationTempTbl
+        ngefPrefLocation = Global.GalraNo.Epm.Components.Reports.Misc.ReportTempTbls.mmPrefLocationsTempTbl
+    End Enum
+    Public Enum EPMFilterType As Byte
+        ngefLocation = NGEPMFilterType.ngefLocation
+        ngefPrefLocation = NGEPMFilterType.ngefPrefLocation
+    End Enum
+    Public Enum RptTempTblType As Byte
+        RptUserTbl = Global.GalraNo.Epm.Components.Reports.Misc.ReportTempTbls.mmCustomTempTbl
+    End Enum
+    Public Enum ReportType As Byte
+        ngReportTypeEncounterMaster = 240
+        ngReportTypeJobDetailSummary = 241
+        ngReportTypeClaimsTracking = 242
+    End Enum
 End Class

@@ -112,7 +112,7 @@ Partial Public Class frmRptDesigner
             ' Spread columns of width zero are skipped, which leaves their Excel columns empty.
             If iNolCol <> 0 Then
                 'Don't include first 2 invisible column in report
-                If sprReport.get_ColWidth(iREXCol) > 0 Then
+                If sprReport.ColWidth(iREXCol) > 0 Then
                     'There are many invisible columns in the spread, need to
                     '   make sure they are not in the Excel file
 
@@ -408,7 +408,7 @@ Partial Public Class frmRptDesigner
                             ' If no column from the midpoint down to 1 is wider than 15, the cell
                             ' is added with no value at the midpoint.
                             For iColumn = CInt(IIf(moCells.Cols = 1, 1, Math.Round(moCells.Cols / 2))) To 1 Step -1
-                                If sprHeader.get_ColWidth(iColumn) > 15 Then
+                                If sprHeader.ColWidth(iColumn) > 15 Then
                                     oCell.HorizontalAlignment = -4108
                                     oCell.Value = vText
                                     Exit For
@@ -419,7 +419,7 @@ Partial Public Class frmRptDesigner
                             For iColumn = moCells.Cols To 1 Step -1
                                 ' If no column is wider than 9, the cell is added with no value at
                                 ' whatever location was set last.
-                                If sprHeader.get_ColWidth(iColumn) > 9 Then
+                                If sprHeader.ColWidth(iColumn) > 9 Then
                                     oCell.Value = vText
                                     moCells.SetLocation(iRow, iColumn)
                                     Exit For

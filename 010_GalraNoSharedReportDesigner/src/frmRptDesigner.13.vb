@@ -39,37 +39,37 @@ Partial Public Class frmRptDesigner
                     ' Each report column i owns two grid columns: data at i * 2 and a spacer at i
                     ' * 2 + 1 (column 3 uses grid columns 6 and 7), so hiding a column zeroes
                     ' both.
-                    .set_ColWidth((i * 2), 0)
-                    .set_ColWidth(((i * 2) + 1), 0)
+                    .ColWidth((i * 2)) = 0
+                    .ColWidth(((i * 2) + 1)) = 0
                 ElseIf Not macColumns(i).ColumnGroupBy Then
                     If mcRptProps.ReportMemorized Then
-                        .set_ColWidth((i * 2), macColumns(i).ColumnWidth)
-                        .set_ColWidth(((i * 2) + 1), 20)
+                        .ColWidth((i * 2)) = macColumns(i).ColumnWidth
+                        .ColWidth(((i * 2) + 1)) = 20
                     Else
                         ' Unmemorized non-group-by columns only set grid column 1 here; their data
                         ' and spacer widths come from the next block, so in totals-only mode they
                         ' keep whatever width the grid already had.
-                        .set_ColWidth(1, 3)
+                        .ColWidth(1) = 3
                     End If
                     If Not mcRptProps.ReportTotalsOnly Then
                         ' Only after a filter change, a column whose grid width is 0 but whose
                         ' stored width is positive gets that width back and is auto-sized;
                         ' otherwise the stored width is applied as is.
-                        If macColumns(i).ColumnWidth > 0 And .get_ColWidth((i * 2)) = 0 And bChangedFilter Then
-                            .set_ColWidth((i * 2), macColumns(i).ColumnWidth)
+                        If macColumns(i).ColumnWidth > 0 And .ColWidth((i * 2)) = 0 And bChangedFilter Then
+                            .ColWidth((i * 2)) = macColumns(i).ColumnWidth
                             MMSetAutoSizeColWidth((i * 2))
                         Else
-                            .set_ColWidth((i * 2), macColumns(i).ColumnWidth)
+                            .ColWidth((i * 2)) = macColumns(i).ColumnWidth
                         End If
-                        .set_ColWidth(((i * 2) + 1), 20)
+                        .ColWidth(((i * 2) + 1)) = 20
                     End If
                 Else
                     If mcRptProps.ReportMemorized Then
-                        .set_ColWidth((i * 2), macColumns(i).ColumnWidth)
-                        .set_ColWidth(((i * 2) + 1), 20)
+                        .ColWidth((i * 2)) = macColumns(i).ColumnWidth
+                        .ColWidth(((i * 2) + 1)) = 20
                     Else
-                        .set_ColWidth((i * 2), 3)
-                        .set_ColWidth(((i * 2) + 1), 20)
+                        .ColWidth((i * 2)) = 3
+                        .ColWidth(((i * 2) + 1)) = 20
                     End If
                     If i = 1 Then
                         bHasCol = True
@@ -80,12 +80,12 @@ Partial Public Class frmRptDesigner
                             If macColumns(iColIndex).ColumnWidth > 0 Then
                                 If macColumns(iColIndex).SubTotal Or macColumns(iColIndex).ReportTotal Or macColumns(iColIndex).ColumnCount Or macColumns(iColIndex).CalcColumn Or macColumns(iColIndex).ColumnGroupBy Then
                                     bHasCol = False
-                                    .set_ColWidth(1, 3)
+                                    .ColWidth(1) = 3
                                 End If
                                 Exit For
                             End If
                         Next
-                        If bHasCol Then .set_ColWidth(1, 3)
+                        If bHasCol Then .ColWidth(1) = 3
                     Else
                         bHasCol = True
                         For iColIndex = (i + 1) To miColumns
@@ -96,17 +96,17 @@ Partial Public Class frmRptDesigner
                                     ' report column; for i = 3 it is grid column 5, which is (3 -
                                     ' 1) * 2 + 1, so a group-by column narrows the gap in front of
                                     ' it to 3.
-                                    .set_ColWidth((i + (i - 1)), 3)
+                                    .ColWidth((i + (i - 1))) = 3
                                 End If
                                 Exit For
                             End If
                         Next
-                        If bHasCol Then .set_ColWidth((i + (i - 1)), 3)
+                        If bHasCol Then .ColWidth((i + (i - 1))) = 3
                     End If
                 End If
             Next i
             ' The last grid column is always hidden.
-            .set_ColWidth(.MaxCols, 0)
+            .ColWidth(.MaxCols) = 0
         End With
     End Sub
 

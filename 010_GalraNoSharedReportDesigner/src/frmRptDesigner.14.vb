@@ -158,7 +158,7 @@ Partial Public Class frmRptDesigner
 			.SetDefaults()
 			.ReportName = "Preview " & mcRptProps.ReportName
 
-			.ReportOrientation = CShort(IIf(mcRptProps.ReportPrintLandscape, MITAREXPrintControl.OrientationSettings.Landscape, MITAREXPrintControl.OrientationSettings.Portrait))
+			.ReportOrientation = CShort(IIf(mcRptProps.ReportPrintLandscape, GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.Landscape, GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.Portrait))
 			.ReportHeader = mcHeader
 			.ReportFooter = mcFooter
 			.ReportDateTime = msDateTime

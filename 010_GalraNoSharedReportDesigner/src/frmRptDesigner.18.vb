@@ -199,7 +199,7 @@ Partial Public Class frmRptDesigner
             'On a calc column, didn't have a filter type of Money, and was not formatted as Money
             'so we need to help out the column filter type identification.
             If macColumns(iCol).ColumnFormat = mmMoneyFormat Then
-                sTotal = MMFormatReportTotal(dValue, modGlobals.FilterApplyToColumns.cColumnTypeMoney, mmMoneyFormat, iCol)
+                sTotal = MMFormatReportTotal(dValue, ReportFilterType.mmReportMoneyType, mmMoneyFormat, iCol)
             Else
                 sTotal = MMFormatReportTotal(dValue, macColumns(iCol).FilterType, macColumns(iCol).ColumnFormat, iCol)
             End If

@@ -101,28 +101,28 @@ Partial Public Class frmRptDesigner
                                 ' dData is turned into text with the current culture here. A whole
                                 ' number like 12 has no "." and falls to the comma test or the
                                 ' column's own format, while 12.5 gets two decimals.
-                                If InStr(1, dData, ".") > 0 Then
+                                If InStr(1, CStr(dData), ".") > 0 Then
                                     'Note: the format command has a ZERO, not a letter "O"!!!!!!
                                     sTot = VB6.Format(dData, "#,##0.00;-#,##0.00")
-                                ElseIf InStr(1, dData, ",") > 0 Then
+                                ElseIf InStr(1, CStr(dData), ",") > 0 Then
                                     sTot = VB6.Format(dData, "#,##0;-#,##0")
                                 Else
                                     sTot = VB6.Format(dData, macColumns(iCol).ColumnFormat)
                                 End If
                             Case 2 'eg (4.00)
-                                If InStr(1, dData, ".") > 0 Then
+                                If InStr(1, CStr(dData), ".") > 0 Then
                                     'Note: the format command has a ZERO, not a letter "O"!!!!!!
                                     sTot = VB6.Format(dData, "#,##0.00;(#,##0.00)")
-                                ElseIf InStr(1, dData, ",") > 0 Then
+                                ElseIf InStr(1, CStr(dData), ",") > 0 Then
                                     sTot = VB6.Format(dData, "#,##0;(#,##0)")
                                 Else
                                     sTot = VB6.Format(dData, macColumns(iCol).ColumnFormat)
                                 End If
                             Case 3 'eg. 4.00-
-                                If InStr(1, dData, ".") > 0 Then
+                                If InStr(1, CStr(dData), ".") > 0 Then
                                     'Note: the format command has a ZERO, not a letter "O"!!!!!!
                                     sTot = VB6.Format(dData, "#,##0.00;#,##0.00-")
-                                ElseIf InStr(1, dData, ",") > 0 Then
+                                ElseIf InStr(1, CStr(dData), ",") > 0 Then
                                     sTot = VB6.Format(dData, "#,##0;#,##0-")
                                 Else
                                     sTot = VB6.Format(dData, macColumns(iCol).ColumnFormat)
@@ -181,7 +181,7 @@ Partial Public Class frmRptDesigner
                 'Don't want decimals with 00 in decimal place
                 'It is highly unlikely a total would have than many
                 'digits to the right of the decimal.
-                If Right(sTot, 1) = "." Or Right(sTot, 2) = ".)" Or Right(sTot, 2) = ".-" Then
+                If Strings.Right(sTot, 1) = "." Or Strings.Right(sTot, 2) = ".)" Or Strings.Right(sTot, 2) = ".-" Then
                     sTot = Replace(sTot, ".", vbNullString)
                 End If
         End Select
@@ -565,9 +565,9 @@ L_Done:
                 '- Temporarily store for later use
                 sNullField = sTempString
                 '- If we're preceded by AND, WHERE, or nothing, handle accordingly
-                If UCase$(Left$(Trim$(sTempString), 3)) = "AND" Then
+                If UCase$(Strings.Left(Trim$(sTempString), 3)) = "AND" Then
                     sTempString = Mid$(sTempString, 1, 3) + " (" + Mid$(sTempString, 4)
-                ElseIf UCase$(Left$(Trim$(sTempString), 5)) = "WHERE" Then
+                ElseIf UCase$(Strings.Left(Trim$(sTempString), 5)) = "WHERE" Then
                     sTempString = Mid$(sTempString, 1, 5) + " (" + Mid$(sTempString, 6)
                 Else
                     sTempString = "(" + sTempString
@@ -576,9 +576,9 @@ L_Done:
                 '- Add NOT EXISTS and clear sBuffer for later detection
                 sTempString = sTempString + " <>"
                 '- Clear sNullField for later use
-                If UCase$(Left$(Trim$(sNullField), 3)) = "AND" Then
+                If UCase$(Strings.Left(Trim$(sNullField), 3)) = "AND" Then
                     sNullField = Mid$(sNullField, 4)
-                ElseIf UCase$(Left$(Trim$(sNullField), 5)) = "WHERE" Then
+                ElseIf UCase$(Strings.Left(Trim$(sNullField), 5)) = "WHERE" Then
                     sNullField = Mid$(sNullField, 6)
                 Else
                     sNullField = ")"
@@ -670,9 +670,9 @@ L_Done:
                     '- Temporarily store for later use
                     sNullField = sTempString
                     '- If we're preceded by AND, WHERE, or nothing, handle accordingly
-                    If UCase$(Left$(Trim$(sTempString), 3)) = "AND" Then
+                    If UCase$(Strings.Left(Trim$(sTempString), 3)) = "AND" Then
                         sTempString = Mid$(sTempString, 1, 3) & " (" & Mid$(sTempString, 4)
-                    ElseIf UCase$(Left$(Trim$(sTempString), 5)) = "WHERE" Then
+                    ElseIf UCase$(Strings.Left(Trim$(sTempString), 5)) = "WHERE" Then
                         sTempString = Mid$(sTempString, 1, 5) & " (" & Mid$(sTempString, 6)
                     Else
                         sTempString = "(" & sTempString
@@ -681,9 +681,9 @@ L_Done:
                     '- Add NOT EXISTS and clear sBuffer for later detection
                     sTempString = sTempString & " <>"
                     '- Clear sNullField for later use
-                    If UCase$(Left$(Trim$(sNullField), 3)) = "AND" Then
+                    If UCase$(Strings.Left(Trim$(sNullField), 3)) = "AND" Then
                         sNullField = Mid$(sNullField, 4)
-                    ElseIf UCase$(Left$(Trim$(sNullField), 5)) = "WHERE" Then
+                    ElseIf UCase$(Strings.Left(Trim$(sNullField), 5)) = "WHERE" Then
                         sNullField = Mid$(sNullField, 6)
                     Else
                         sNullField = ")"

@@ -44,7 +44,7 @@ Partial Public Class frmRptDesigner : Inherits NGEPMBaseForm
 
         ' Only the part before the first comma is used, so "a.col, b.col" becomes "a.col".
         If InStr(sColumn, ",") <> 0 Then
-            sColumn = Left(sColumn, InStr(sColumn, ",") - 1)
+            sColumn = Strings.Left(sColumn, InStr(sColumn, ",") - 1)
         End If
 
         MMFormatSQLWhereExp = vbNullString
@@ -146,7 +146,7 @@ Partial Public Class frmRptDesigner : Inherits NGEPMBaseForm
         Select Case yType
             Case 2, 4, 6, 9 'TEXT
                 ' A LIKE condition wraps the value in wildcards, so "smi" becomes '%smi%'.
-                If UCase(Right(Trim(sWhere), 4)) = "LIKE" Then
+                If UCase(Strings.Right(Trim(sWhere), 4)) = "LIKE" Then
                     sWhere = sWhere & "'%" & MMEscapeSQLText(sData) & "%' "
                 Else
                     sWhere = sWhere & "'" & MMEscapeSQLText(sData) & "' "
@@ -452,6 +452,53 @@ ErrHnd:
         colPos.Clear()
         RowNo = 0
         ColNo = 0
+    End Sub
+
+    ''' <summary>
+    ''' The find dialog's search, run by bgWorker: from the cell where a stopped search left off
+    ''' (RowNo, ColNo), each report cell whose text holds the dialog's search word (matching case when
+    ''' the dialog asks for it) is coloured yellow and kept in rowPos and colPos, and the dialog's count
+    ''' follows searchCount. The header rows and the separator and row-type columns are not searched. A
+    ''' cancel or stop ends the walk at the next cell.
+    ''' </summary>
+    Private Sub bgWorker_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs)
+        Dim sKeyWord As String
+        Dim eCompare As CompareMethod
+        Dim vText As Object = Nothing
+
+        IsCancelled = False
+        IsClosed = False
+        IsStopped = False
+
+        sKeyWord = cSysForms.SearchKeyWord
+        If sKeyWord = vbNullString Then Exit Sub
+        eCompare = IIf(cSysForms.SearchMatchCase, CompareMethod.Binary, CompareMethod.Text)
+
+        If RowNo <= sprReport.RowsFrozen Then
+            RowNo = sprReport.RowsFrozen + 1
+            ColNo = 2
+        End If
+
+        Do While RowNo <= sprReport.MaxRows
+            Do While ColNo < sprReport.MaxCols
+                If bgWorker.CancellationPending Then
+                    e.Cancel = True
+                    Exit Sub
+                End If
+                vText = Nothing
+                sprReport.GetText(ColNo, RowNo, vText)
+                If InStr(1, CStr(vText), sKeyWord, eCompare) > 0 Then
+                    rowPos.Add(RowNo)
+                    colPos.Add(ColNo)
+                    searchCount = searchCount + 1
+                    sprReport.SetCellBackColor(RowNo, ColNo, Color.Yellow)
+                    cSysForms.ReportSearchCount = searchCount
+                End If
+                ColNo = ColNo + 2
+            Loop
+            ColNo = 2
+            RowNo = RowNo + 1
+        Loop
     End Sub
 
     Private Sub bgworker_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)

@@ -442,15 +442,15 @@ Partial Public Class frmRptDesigner
             ' A silent run can leave the header at width 0. In that case each column gets a
             ' fixed 60 instead of a share of 0.
             If gcMisc.SilentMode And .Width = 0 Then
-                .set_ColWidth(1, 10.0! * 6.0!)
-                .set_ColWidth(2, 10.0! * 6.0!)
-                .set_ColWidth(3, 10.0! * 6.0!)
+                .ColWidth(1) = 10.0! * 6.0!
+                .ColWidth(2) = 10.0! * 6.0!
+                .ColWidth(3) = 10.0! * 6.0!
             Else
                 ' Widths are a quarter, a half and a quarter of .Width, with about 6.67 taken
                 ' off the outer two. For example, a width of 1200 gives 293, 600 and 293.
-                .set_ColWidth(1, CInt((.Width / 4) - (40 / 6)))
-                .set_ColWidth(2, CInt((.Width / 2)))
-                .set_ColWidth(3, CInt((.Width / 4) - (40 / 6)))
+                .ColWidth(1) = CInt((.Width / 4) - (40 / 6))
+                .ColWidth(2) = CInt((.Width / 2))
+                .ColWidth(3) = CInt((.Width / 4) - (40 / 6))
             End If
 
 

@@ -362,30 +362,18 @@ Partial Public Class frmRptDesigner
     ' Spread objects.
     Private WithEvents moCells As MITAREXExcelCells
 
-	' color variable
-	Private ReadOnly DKGREEN As Color = Color.DarkGreen
 
 	' Instance of the report types transactions object.
 
 	' Lets store the report information here. This is received through a property so we do not
 	' need to reload the report information each time it is needed.
 
-	' The application's name.
-	Private msAppName As String = System.AppDomain.CurrentDomain.FriendlyName
 
 	' Run audit report starts as false
 
 	' Arrays for snapshot
 
 	' Report variables
-	Private mnuPopup As New MITAREXPopupMenuList
-	Private mnuFont As New MITAREXPopupMenuList
-	''' <summary>
-	''' These are 1 by 1 bitmaps until the positions are drawn.
-	''' </summary>
-	Private pDrill As New Bitmap(1, 1)	' use to draw positions
-	Private pSplit As New Bitmap(1, 1)	' use to draw positions
-	Private pPoint As New Bitmap(1, 1)	' use to draw positions
 
 	' Large report bypass vars
 

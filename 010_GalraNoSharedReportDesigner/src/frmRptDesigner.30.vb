@@ -337,7 +337,7 @@ Partial Public Class frmRptDesigner
                                 sAsOfPlusOne = "__/__/____"
                             Else
                                 sAsOfPlusOne = VB6.Format(VB6.Format(VB.Left(VB.Right(macFilterFields(iFields).DefaultData, 9), 8), "####/##/##"), "mm/dd/yyyy")
-                                sAsOfPlusOne = VB6.Format(DateAdd(DateInterval.Day, 1, sAsOfPlusOne), "mm/dd/yyyy")
+                                sAsOfPlusOne = VB6.Format(DateAdd(DateInterval.Day, 1, CDate(sAsOfPlusOne)), "mm/dd/yyyy")
                                 sAsOfPlusOne = VB.Right(sAsOfPlusOne, 4) & VB.Left(sAsOfPlusOne, 2) & VB.Mid(sAsOfPlusOne, 4, 2)
                             End If
                         End If

@@ -373,7 +373,7 @@ PROC_ERR:
         Dim iCount, iStart As Short
         Dim ssMain As Components.UI.MITAREXSpread
 
-        pSplit = LoadResPicture(ImageConst.picSplitLt, ImageConst.LoadResLibrary)
+        Call GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(pSplit, "REPORTCOLUMN")
 
         ssMain = sprReport
 

@@ -324,7 +324,7 @@ Partial Class frmRptDesigner
 			Me.Visible = False
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 			If meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRXML And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRTypeIDReportID Then
-				If (Not (mcPlaybook Is Nothing)) Then mcPlaybook.MMStatusMsg(, "Generating Report...")
+				If (Not (mcPlaybook Is Nothing)) Then mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusUser, "Generating Report...")
 			End If
 			mcMisc.SetFormDefaults(Me, True)
 		End If
@@ -400,7 +400,7 @@ Partial Class frmRptDesigner
 		
 		If mcMisc.SilentMode = False Then
 			If (Not (meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRTypeIDReportID)) Then
-				If (Not (mcPlaybook Is Nothing)) Then mcPlaybook.MMStatusMsg()
+				If (Not (mcPlaybook Is Nothing)) Then mcPlaybook.MMStatusMsg(StatusMsgCalls.mmStatusReady)
 			End If
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 		End If

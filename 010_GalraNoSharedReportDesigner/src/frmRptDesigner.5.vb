@@ -616,14 +616,14 @@ Partial Public Class frmRptDesigner
                 For iCalledByRow = 1 To miColumns
                     If macColumns(iCalledByRow).SubTotal = False And macColumns(iCalledByRow).ColumnGroupBy = False And macColumns(iCalledByRow).ColumnWidth >= 0 Then 'If subtotal = -1 and groupby total = 0 then ok make invisible
                         'this converts any SubTotal>0 and Groupbytotal row equal 0 to column setting to 0
-                        .set_ColWidth(iCalledByRow * 2, 0)
-                        .set_ColWidth((iCalledByRow * 2) + 1, 0)
+                        .ColWidth(iCalledByRow * 2) = 0
+                        .ColWidth((iCalledByRow * 2) + 1) = 0
                     End If
 
                     ' A memorized report keeps its saved group-by width; any other report gets a
                     ' fixed width of 80.
                     If macColumns(iCalledByRow).ColumnGroupBy = True And mcRptProps.ReportMemorized = False Then
-                        .set_ColWidth(iCalledByRow * 2, 80)
+                        .ColWidth(iCalledByRow * 2) = 80
                     End If
                 Next
 
@@ -658,7 +658,7 @@ Partial Public Class frmRptDesigner
                                         .Col = 0
                                         .Row = lRow
                                         .Row2 = lRow
-                                        .CellBorderType = FPSpreadADO.CellBorderTypeConstants.CellBorderTypeNone
+                                        .CellBorderType = GalraNo.Epm.Components.UI.MITAREXSpread.BorderTypes.BORDER_TYPE_NONE
                                         .Action = 16 'ssActionClearText=16, Missing Enum
                                         .BlockMode = False
 
@@ -689,8 +689,8 @@ Partial Public Class frmRptDesigner
                                         ' text width unless the report is memorized.
                                         lCount = .MaxTextCellWidth
 
-                                        If lCount > .get_ColWidth(iCalledByGroupByCols * 2) And mcRptProps.ReportMemorized = False Then
-                                            .set_ColWidth(iCalledByGroupByCols * 2, lCount)
+                                        If lCount > .ColWidth(iCalledByGroupByCols * 2) And mcRptProps.ReportMemorized = False Then
+                                            .ColWidth(iCalledByGroupByCols * 2) = lCount
                                         End If
                                     End If
 
@@ -740,7 +740,7 @@ Partial Public Class frmRptDesigner
                                         .Col = 0
                                         .Row = lRow
                                         .Row2 = lRow
-                                        .CellBorderType = FPSpreadADO.CellBorderTypeConstants.CellBorderTypeNone
+                                        .CellBorderType = GalraNo.Epm.Components.UI.MITAREXSpread.BorderTypes.BORDER_TYPE_NONE
                                         .Action = 16 'ssActionClearText=16, Missing Enum
                                         .BlockMode = False
 
@@ -766,8 +766,8 @@ Partial Public Class frmRptDesigner
 
                                         lCount = .MaxTextCellWidth
 
-                                        If lCount > .get_ColWidth(iCalledByGroupByCols * 2) And mcRptProps.ReportMemorized = False Then
-                                            .set_ColWidth(iCalledByGroupByCols * 2, lCount)
+                                        If lCount > .ColWidth(iCalledByGroupByCols * 2) And mcRptProps.ReportMemorized = False Then
+                                            .ColWidth(iCalledByGroupByCols * 2) = lCount
                                         End If
                                     End If
 

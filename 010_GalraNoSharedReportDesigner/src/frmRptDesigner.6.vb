@@ -156,7 +156,7 @@ L1:
             ' empties every cell left by an earlier export.
             .Col = -1
             .Row = -1
-            .Action = Epm.Components.UI.ActionConstants.ActionClearText
+            .Action = Epm.Components.UI.MITAREXSpread.ActionConstants.ActionClearText
             .BlockMode = False
             '///////////////////
 
@@ -344,7 +344,7 @@ L1:
                                         .Col2 = iExportCol
                                         .Row = iRows
                                         .Row2 = iRows
-                                        .TypeHAlign = Epm.Components.UI.TypeHAlignConstants.TypeHAlignCenter
+                                        .TypeHAlign = Epm.Components.UI.MITAREXSpread.TypeHAlignConstants.TypeHAlignCenter
                                         Exit For
                                     End If
                                 Next iExportCol
@@ -359,7 +359,7 @@ L1:
                                         .Col2 = iExportCol
                                         .Row = iRows
                                         .Row2 = iRows
-                                        .TypeHAlign = Epm.Components.UI.TypeHAlignConstants.TypeHAlignRight
+                                        .TypeHAlign = Epm.Components.UI.MITAREXSpread.TypeHAlignConstants.TypeHAlignRight
                                         Exit For
                                     End If
                                 Next iExportCol
@@ -410,7 +410,7 @@ L1:
             .Font = VB6.FontChangeBold(.Font, True)
             .ForeColor = DKGREEN
             .Font = VB6.FontChangeUnderline(.Font, False)
-            .TypeHAlign = Epm.Components.UI.TypeHAlignConstants.TypeHAlignCenter
+            .TypeHAlign = Epm.Components.UI.MITAREXSpread.TypeHAlignConstants.TypeHAlignCenter
             .BlockMode = False
 
             '/////////////////////////// Set the report spreadsheet to not display the Column letter header.
@@ -478,7 +478,7 @@ L2:
             .BlockMode = True
             .Col = -1
             .Row = -1
-            .Action = Epm.Components.UI.ActionConstants.ActionClearText
+            .Action = Epm.Components.UI.MITAREXSpread.ActionConstants.ActionClearText
             .BlockMode = False
             '///////////////////
 
@@ -496,8 +496,7 @@ L2:
             .MaxRows = iSprRows + iHeaderRows + 1
 
             '/////////////////////////// Move Headers to the top of Export Spreadsheet
-            Dim oWriter As New System.IO.StreamWriter(sFilePub, False)
-            Try
+            Using oWriter As New System.IO.StreamWriter(sFilePub, False)
                 For iRows = 1 To iHeaderRows
                     For iCols = 1 To 3
                         vCellValue = Nothing
@@ -608,13 +607,9 @@ L2:
                     End If
 
                 Next
-            Finally
                 ' The writer is disposed even when a write fails, so the file is closed before the
                 ' error handler runs.
-                If oWriter IsNot Nothing Then
-                    oWriter.Dispose()
-                End If
-            End Try
+            End Using
 
 
             '// We are removing the rows for the ReportTotalsOnly
@@ -728,7 +723,7 @@ L2:
             .Font = VB6.FontChangeBold(.Font, True)
             .ForeColor = DKGREEN
             .Font = VB6.FontChangeUnderline(.Font, False)
-            .TypeHAlign = Epm.Components.UI.TypeHAlignConstants.TypeHAlignCenter
+            .TypeHAlign = Epm.Components.UI.MITAREXSpread.TypeHAlignConstants.TypeHAlignCenter
             .BlockMode = False
 
             '/////////////////////////// Set the report spreadsheet to not display the Column letter header.

@@ -33,13 +33,8 @@ Partial Public Class frmRptDesigner
 	''' These messages are shown to users; each internal error ends with a new line and a request to
 	''' contact technical support.
 	''' </summary>
-	Const mmMsgUnionSQL As String = "Internal reporting error.  Union found in filter SQL." & vbNewLine & "Please contact technical support."
-	Const mmMsgColumnMisMatch As String = "Internal reporting error.  Number of columns setup does not match query." & vbNewLine & "Please contact technical support."
 	Const mmMsgAskRemoveCol As String = "Do you want to remove this column from the report?"
-	Const mmMsgFontChange As String = "Internal reporting error.  Unable to set report font." & vbNewLine & "Please contact technical support."
 	Const mmMsgToolbarErr As String = "Internal reporting error.  Unable to setup report toolbar." & vbNewLine & "Please contact technical support."
-	Const mmMsgSubScript As String = "Internal reporting error.  Attempting to set SQL type with invalid subscript." & vbNewLine & "Please contact technical support."
-	Const mmMsgReportLoad As String = "Report failed to receive correct parameters and will not load." & vbNewLine & "Please contact technical support."
 	' CR10148
 	Const mmMsgGroupBy As String = "Current database does not support calculations on the amount of columns you have selected." & vbNewLine & "Please remove one or more columns from the column list and try again."
 

@@ -55,7 +55,7 @@ Friend Class frmRptGraph
     Private mbGroupByRpt As Boolean
     Private macColumns() As MITAREXReportColumns
     Private mcReportFunctions As MITAREXReportFunctions = New MITAREXReportFunctions
-    Private moChartConfiguration As NGEPMChartConfiguration
+    Private moChartConfiguration As GalraNo.Shared.Dashboard.Widgets.NGChartConfiguration
     Private mcSpread As MITAREXSpread
     Private mnuPopup As MITAREXPopupMenuList = New MITAREXPopupMenuList
     Private msReportName As String
@@ -712,7 +712,7 @@ Friend Class frmRptGraph
             ' The configuration object and its handlers are created once per form load. Its events
             ' change the chart live.
             If moChartConfiguration Is Nothing Then
-                moChartConfiguration = New NGEPMChartConfiguration
+                moChartConfiguration = New GalraNo.Shared.Dashboard.Widgets.NGChartConfiguration
                 AddHandler moChartConfiguration.ColorChanged, AddressOf frmChartConfiguration_ChartColor
                 AddHandler moChartConfiguration.ChartChanged, AddressOf frmChartConfiguration_ChartChanged
                 AddHandler moChartConfiguration.Rotate, AddressOf frmChartConfiguration_Rotate
@@ -843,11 +843,11 @@ Friend Class frmRptGraph
 
             sNames(0) = chartRptGraph.Name
             With moChartConfiguration
-                .DataSeries = chartRptGraph.DataSeries
+                .Data = chartRptGraph.DataSeries
                 .ChartNumber = 1
                 .ChartColor = chartRptGraph.ChartColor
                 .ChartNames = sNames
-                .SeriesCount = chartRptGraph.SeriesCount
+                .SetSeries = chartRptGraph.SeriesCount
                 .ChartLegend = chartRptGraph.ChartLegend
                 .ChartType = chartRptGraph.ChartType
                 .ChartZoom = CInt(chartRptGraph.ChartZoom)

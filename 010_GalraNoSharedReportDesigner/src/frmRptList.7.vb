@@ -106,7 +106,7 @@ Partial Friend Class frmRptList
 				sUsers = sUsers & sUser & ","
 			End If
 		Next i
-		If sUsers <> vbNullString Then sUsers = Left(sUsers, Len(sUsers) - 1)
+		If sUsers <> vbNullString Then sUsers = Strings.Left(sUsers, Len(sUsers) - 1)
 
         If sMode = "RUN" Then
             sTable = "report_sec_grp_allwd_run"
@@ -133,7 +133,7 @@ Partial Friend Class frmRptList
 				sSecGroups = sSecGroups & sUser & ","
 			End If
 		Next i
-		If sSecGroups <> vbNullString Then sSecGroups = Left(sSecGroups, Len(sSecGroups) - 1)
+		If sSecGroups <> vbNullString Then sSecGroups = Strings.Left(sSecGroups, Len(sSecGroups) - 1)
 		Exit Sub
 
 ' Any failure while querying is reported through MMErrorMsg, and the lists built so far are kept

@@ -12,7 +12,7 @@ Partial Class frmRptList
 		Try
 			Me.Location = New Point(-9999, -9999)
 
-			GalraNo.[Shared].MemClean.Statics.Clean(GetType(modReport), Me)
+			GalraNo.[Shared].MemClean.Statics.Clean(GetType(modDesigner), Me)
 
             If Disposing Then
                 If Not components Is Nothing Then

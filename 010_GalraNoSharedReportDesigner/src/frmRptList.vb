@@ -138,6 +138,11 @@ Partial Friend Class frmRptList
             mbMemSystemReportBoolParm1 = Value
         End Set
     End Property
+    Public WriteOnly Property MemMemorizedReportType() As ReportTypes
+        Set(ByVal Value As ReportTypes)
+            miMemReportType = Value
+        End Set
+    End Property
 
     '---------------
     Public WriteOnly Property RptDesignerMode() As SydeNia.ReportDesignerMode

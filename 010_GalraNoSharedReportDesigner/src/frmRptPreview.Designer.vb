@@ -22,7 +22,7 @@ Partial Class frmRptPreview
 	'Required by the Windows Form Designer
 	Private components As System.ComponentModel.IContainer
 	Public ToolTip1 As System.Windows.Forms.ToolTip
-    Public WithEvents vsPrinter As MITAREXPrintControl
+    Public WithEvents vsPrinter As GalraNo.Epm.Components.Printer.MITAREXPrintControl
     Public WithEvents _linSeparatorShadow_0 As System.Windows.Forms.Label
     Public WithEvents _linSeparator_0 As System.Windows.Forms.Label
     Public WithEvents _cmdSmallTool_0 As GalraNo.Epm.Components.UI.MITAREXToolButton

@@ -1192,6 +1192,65 @@ Friend Class frmRptPreview
 
     End Sub
 
+    ''' <summary>
+    ''' Called by MMCheckReportRow for a subtotal or report total row (sRowType is the row's marker):
+    ''' prints the row's cells, laid out as a detail line's, in that total's font.
+    ''' </summary>
+    Private Sub MMPrintTotalLine(ByVal lSpreadRow As Integer, ByVal sRowType As String)
+
+        Call MMSetRowFont(mmSpecialBody, sRowType)
+        Call MMPrintSpecialLine(lSpreadRow)
+
+    End Sub
+
+    ''' <summary>
+    ''' Called by MMCheckReportRow for an indent (group heading) row: prints the row's cells, laid out
+    ''' as a detail line's, in the indent font.
+    ''' </summary>
+    Private Sub MMPrintIndentedLine(ByVal lSpreadRow As Integer)
+
+        Call MMSetRowFont(mmSpecialBody, mcReportFunctions.mmIndentRow)
+        Call MMPrintSpecialLine(lSpreadRow)
+
+    End Sub
+
+    ''' <summary>
+    ''' Prints one total or indent row in the font already set: each visible report column's text, cut
+    ''' to fit its width, and an empty cell for each zero-width column.
+    ''' </summary>
+    Private Sub MMPrintSpecialLine(ByVal lSpreadRow As Integer)
+
+        Dim iCurrCol As Short
+        Dim sOutput As String
+        Dim vText As Object
+
+        vText = Nothing
+        sOutput = mmColSep
+        For iCurrCol = 2 To mlSpreadCols
+            If iCurrCol Mod 2 <> 1 Then
+                If maiColWidths(iCurrCol) > 0 Then
+                    mcSpread.GetText(iCurrCol, lSpreadRow, vText)
+                    Call MMCheckForOverflow(vText, maiColWidths(iCurrCol))
+                    sOutput = sOutput & vText & mmColSep
+                Else
+                    sOutput = sOutput & vbNullString & mmColSep
+                End If
+            End If
+        Next iCurrCol
+
+        sOutput = Microsoft.VisualBasic.Left(sOutput, Len(sOutput) - 1) & mmRowSep
+
+        With vsPrinter
+            If mbReportDoubleSpace Then
+                .LineSpacing = 13
+            Else
+                .LineSpacing = 7
+            End If
+            .AddTable(msRptFormat, vbNullString, sOutput, Color.Black, Color.Black, True)
+        End With
+
+    End Sub
+
     Private Sub MMPrintDetailLine(ByVal lSpreadRow As Integer)
 
         'Called by MMCheckReportRow this procedure prints the
@@ -1382,17 +1441,17 @@ Friend Class frmRptPreview
                     ' Orientation comes from ReportOrientation, where 1 is landscape, unless
                     ' LoadPrinterControl or a toolbar rebuild set mbOverrideSavedSettings.
                     If ReportOrientation = 1 Then
-                        .Orientation = MITAREXPrintControl.OrientationSettings.orLandscape
+                        .Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orLandscape
                         ActivePrinter.ActivePrintDocument.DefaultPageSettings.Landscape = True
                     Else
-                        .Orientation = MITAREXPrintControl.OrientationSettings.orPortrait
+                        .Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orPortrait
                         ActivePrinter.ActivePrintDocument.DefaultPageSettings.Landscape = False
                     End If
                 End If
 
                 .StartDoc()
 
-                .TableBorder = MITAREXPrintControl.TableBorderSettings.tbNone
+                .TableBorder = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TableBorderSettings.tbNone
 
                 '-- Get the Body Font
                 Call MMGetItemFont(2)
@@ -1443,7 +1502,7 @@ Friend Class frmRptPreview
             '-- Get the Spread Grid information
             mlSpreadCols = .MaxCols - 1
             mlSpreadRows = .MaxRows
-            lColWidthDefault = CShort(.get_ColWidth(1) * 1)
+            lColWidthDefault = CShort(.ColWidth(1) * 1)
 
             ' A first column 480 wide is written as 17 in both format strings, and any other width
             ' is copied as is. This first entry sits under the empty leading cell that every row
@@ -1452,8 +1511,8 @@ Friend Class frmRptPreview
                 msRptFormat = "17|"
                 msRptLineFormat = "17|"
             Else
-                msRptFormat = .get_ColWidth(1) & mmColSep
-                msRptLineFormat = .get_ColWidth(1) & mmColSep
+                msRptFormat = .ColWidth(1) & mmColSep
+                msRptLineFormat = .ColWidth(1) & mmColSep
             End If
 
             msRptColumns = mmColSep
@@ -1496,17 +1555,17 @@ Friend Class frmRptPreview
                     ' wide gives "<-105" in msRptFormat and 100 in maiColWidths. A hidden column
                     ' keeps its raw width, so it ends 5 lower. A zero-width column ends at -5, so
                     ' MMPrintDetailLine prints an empty cell for it.
-                    lColWidth = CShort(.get_ColWidth(iCtr) * 1)
+                    lColWidth = CShort(.ColWidth(iCtr) * 1)
                     .GetText(iCtr, 1, vText)
 
                     '-- Set the column width
-                    If mcSpread.get_ColWidth(iCtr) > 0 Then
+                    If mcSpread.ColWidth(iCtr) > 0 Then
                         If .ColHidden = False Then
-                            lColWidth = MMSetColWidth(CShort(.get_ColWidth(iCtr)), iCtr, vText)
+                            lColWidth = MMSetColWidth(CShort(.ColWidth(iCtr)), iCtr, vText)
                         End If
                     End If
 
-                    If vText <> vbNullString And mcSpread.get_ColWidth(iCtr) > 0 Then
+                    If vText <> vbNullString And mcSpread.ColWidth(iCtr) > 0 Then
                         If mbTextWrapping = False Then
                             MMCheckForOverflow(vText, lColWidth)
                         End If
@@ -1584,9 +1643,9 @@ Friend Class frmRptPreview
             Loop
 
             If miReportAlign = 1 Then
-                .TextAlign = MITAREXPrintControl.TextAlignSettings.taCenter
+                .TextAlign = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings.taCenter
             Else
-                .TextAlign = MITAREXPrintControl.TextAlignSettings.taLeft
+                .TextAlign = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings.taLeft
             End If
 
         End With
@@ -1683,9 +1742,9 @@ Friend Class frmRptPreview
 
             '-- Set the X-Position of the Report Title
             If miReportAlign = 1 Then
-                .TextAlign = MITAREXPrintControl.TextAlignSettings.taCenter
+                .TextAlign = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings.taCenter
             Else
-                .TextAlign = MITAREXPrintControl.TextAlignSettings.taLeft
+                .TextAlign = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings.taLeft
             End If
 
             '-- Print the Column Title line
@@ -1901,7 +1960,7 @@ Friend Class frmRptPreview
 
 
                     '-- Get first line of footer in order to set the justification of the center block
-                    If .Orientation = MITAREXPrintControl.OrientationSettings.orLandscape Then
+                    If .Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orLandscape Then
                         ' The title width is a fixed page width for each orientation, less both
                         ' margins. Example: portrait with margins of 72 each gives 816 - 144 =
                         ' 672, used as a single "*~672" column.
@@ -1922,8 +1981,8 @@ Friend Class frmRptPreview
                         ' practice name uses the main title font.
                         .CurrentY = 19
                         Call MMSetRowFont(mmMainTitle)
-                        .TextAlign = CType(MMGetHeaderAlign(6), MITAREXPrintControl.TextAlignSettings)
-                        If .TextAlign = MITAREXPrintControl.TextAlignSettings.taLeftTop Then
+                        .TextAlign = CType(MMGetHeaderAlign(6), GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings)
+                        If .TextAlign = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings.taLeftTop Then
                             .CurrentX = .MarginLeft
                         End If
                         .AddTable(sFooter, vbNullString, msHeaderPractice, Nothing, Nothing, False)
@@ -1934,8 +1993,8 @@ Friend Class frmRptPreview
                     '-- Print the Main Title
                     If msHdrMainTitle <> vbNullString Then
                         Call MMSetRowFont(mmMainTitle)
-                        .TextAlign = CType(MMGetHeaderAlign(1), MITAREXPrintControl.TextAlignSettings)
-                        If .TextAlign = MITAREXPrintControl.TextAlignSettings.taLeftTop Then
+                        .TextAlign = CType(MMGetHeaderAlign(1), GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings)
+                        If .TextAlign = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings.taLeftTop Then
                             .CurrentX = .MarginLeft
                         End If
                         .AddTable(sFooter, vbNullString, msHdrMainTitle, Nothing, Nothing, False)
@@ -1944,8 +2003,8 @@ Friend Class frmRptPreview
                     '-- Print the Report Title
                     If msHdrReportTitle <> vbNullString Then
                         Call MMSetRowFont(mmReportTitle)
-                        .TextAlign = CType(MMGetHeaderAlign(2), MITAREXPrintControl.TextAlignSettings)
-                        If .TextAlign = MITAREXPrintControl.TextAlignSettings.taLeftTop Then
+                        .TextAlign = CType(MMGetHeaderAlign(2), GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings)
+                        If .TextAlign = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings.taLeftTop Then
                             .CurrentX = .MarginLeft
                         End If
                         .AddTable(sFooter, vbNullString, msHdrReportTitle, Nothing, Nothing, False)
@@ -2258,11 +2317,11 @@ Friend Class frmRptPreview
 
             Call MMSetRowFont(mmDefaultBody)
 
-            .TextAlign = MITAREXPrintControl.TextAlignSettings.taLeftTop
+            .TextAlign = GalraNo.Epm.Components.Printer.MITAREXPrintControl.TextAlignSettings.taLeftTop
 
             sFilterLine = "FILTERS - " & msReportFilters & "[Report Name]: " & msOrigReportName
 
-            If .Orientation = MITAREXPrintControl.OrientationSettings.orLandscape Then
+            If .Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orLandscape Then
                 iTextWidth = 1056
                 iRowCharWidth = 160
             Else
@@ -2328,9 +2387,9 @@ Friend Class frmRptPreview
 						vsPrinter.Device = ActivePrinter.ActivePrintDocument.PrinterSettings.PrinterName
 						vsPrinter.Copies = CInt(ActivePrinter.ActivePrintDocument.PrinterSettings.Copies)
 						If ActivePrinter.ActivePrintDocument.DefaultPageSettings.Landscape Then
-							vsPrinter.Orientation = MITAREXPrintControl.OrientationSettings.orLandscape
+							vsPrinter.Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orLandscape
 						Else
-							vsPrinter.Orientation = MITAREXPrintControl.OrientationSettings.orPortrait
+							vsPrinter.Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orPortrait
 						End If
 						' Only changed settings trigger a rebuild. The override flag keeps
 						' MMInitVSPrinter from putting ReportOrientation back over the chosen
@@ -2360,9 +2419,9 @@ Friend Class frmRptPreview
 							vsPrinter.Device = ActivePrinter.ActivePrintDocument.PrinterSettings.PrinterName
 							vsPrinter.Copies = CInt(ActivePrinter.ActivePrintDocument.PrinterSettings.Copies)
 							If ActivePrinter.ActivePrintDocument.DefaultPageSettings.Landscape Then
-								vsPrinter.Orientation = MITAREXPrintControl.OrientationSettings.orLandscape
+								vsPrinter.Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orLandscape
 							Else
-								vsPrinter.Orientation = MITAREXPrintControl.OrientationSettings.orPortrait
+								vsPrinter.Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orPortrait
 							End If
 							vsPrinter.CurrentPage = CType(ActivePrinter.ActivePrintDocument.PrinterSettings.FromPage, Integer)
 							
@@ -2448,9 +2507,9 @@ Friend Class frmRptPreview
                     vsPrinter.Device = ActivePrinter.ActivePrintDocument.PrinterSettings.PrinterName
                     vsPrinter.Copies = CInt(ActivePrinter.ActivePrintDocument.PrinterSettings.Copies)
                     If ActivePrinter.ActivePrintDocument.DefaultPageSettings.Landscape Then
-                        vsPrinter.Orientation = MITAREXPrintControl.OrientationSettings.orLandscape
+                        vsPrinter.Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orLandscape
                     Else
-                        vsPrinter.Orientation = MITAREXPrintControl.OrientationSettings.orPortrait
+                        vsPrinter.Orientation = GalraNo.Epm.Components.Printer.MITAREXPrintControl.OrientationSettings.orPortrait
                     End If
                 End If
 
@@ -2603,7 +2662,7 @@ Friend Class frmRptPreview
     Private Sub vsPrinter_ErrorEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles vsPrinter.ErrorEvent
         msError = vbNullString
 
-        If vsPrinter.Error = MITAREXPrintControl.PrinterErrorSettings.pceDriverMissingFeature Then
+        If vsPrinter.Error = GalraNo.Epm.Components.Printer.MITAREXPrintControl.PrinterErrorSettings.pceDriverMissingFeature Then
             msError = "Printer driver does not support the requested setting"
         End If
 

@@ -8,4 +8,9 @@ Public Enum BulletTypeEnum
     ' Another version's names (115 SessionAlerts): the image bullet, and the header line.
     mmBullet = ImageBullet
     mmHeader = TextHeader
+    ' Another version's names (010 ReportDesigner): the info and warning bullets are image bullets; alert text is text.
+    ngBulletInfo = ImageBullet
+    ngBulletWarn = ImageBullet
+    IconEnum = ImageBullet
+    enumAlertText = TextBullet
 End Enum

@@ -506,6 +506,13 @@ Public Enum SourceApplication
 	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
 	frmPracticePrefs = 200001
 	ngChart = 200002
+    ' Another version's names (010 ReportDesigner): the playbook; the others have no source and take new values (only uniqueness matters).
+    PlayBook = snxPlaybook
+    BatchUtility = 10001
+    eWorksheet = 10002
+    eSignificantEvents = 10003
+    ngnspire = 10004
+    DESKTOP = 10005
 End Enum
 
 ''' <summary>

@@ -543,6 +543,8 @@ Partial Public Class MITAREXComboEx
         NKDropDownList = DropDownList
         Dropdown = DropDownCombo
         SuggestAppend = 200001
+        ' Another version's names (010 ReportDesigner).
+        zenreroDropDownList = DropDownList
     End Enum
 
 

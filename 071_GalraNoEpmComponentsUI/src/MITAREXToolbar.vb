@@ -6,6 +6,10 @@ Public Enum ButtonStyleConstants
     Win3X
     ActiveBorders
     Borderless
+    ' Another version's names (010 ReportDesigner): the normal style follows the system; the rounded one has no member above
+    ' and takes a new value (only uniqueness matters).
+    scNormalButtonStyle = FollowOS
+    epmRoundedButton = 10001
 End Enum
 
 Public Enum ControlAlignments
@@ -18,6 +22,9 @@ Public Enum ControlAlignments
     RightBottom
     RightMiddle
     RightTop
+    ' Another version's names (010 ReportDesigner): centred, and top left.
+    epmAlignCenter = CenterMiddle
+    scTopLeftWithScale = LeftTop
 End Enum
 
 Public Enum Font3DConstants
@@ -27,6 +34,9 @@ Public Enum Font3DConstants
     InsetLight
     InsetHeavy
     DropShadow
+    ' Another version's names (010 ReportDesigner).
+    sc3DNone = NoneFont3D
+    None = NoneFont3D
 End Enum
 
 Partial Public Class MITAREXToolButton
@@ -415,6 +425,8 @@ Partial Public Class MITAREXToolButton
     Enum ButtonTypes
         CommandButton
         PushButton
+        ' Another version's names (010 ReportDesigner): the plain button.
+        ButtonNormal = CommandButton
     End Enum
 
     Public Overloads Property ButtonType() As ButtonTypes

@@ -1008,6 +1008,8 @@ Partial Public Class MITAREXImages
 
         'Add icon to appointment tool bar
         ApptPatientPortalIndIcon = 1025
+        ' Another version's name (010 ReportDesigner): the report graph's chart icon.
+        FACE_CHART_16 = BarGraph
     End Enum
 
     ''' <summary>

@@ -110,6 +110,8 @@ Public Enum SearchMode
 
     ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
     fSelectOrAddModify = 200001
+    ' Another version's name (010 ReportDesigner); no source gives its mode, so a new value.
+    EMR_SEARCH = 10001
 End Enum
 Public Enum ViewByDefaultValues
     ngViewByUndefined

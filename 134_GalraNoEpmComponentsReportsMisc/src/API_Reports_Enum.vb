@@ -543,6 +543,42 @@ Public Enum ReportTypes
     mmReportConvertInProgressShowFilter = 40
     mmReportChargeLiabilityMovement = 41    ' Report for Liability Movement
     mmReportAnesthesiaConcurrencyAudit = 42 ' Anesthesia Concurrency Audit Report
+    ' The report snapshot loader's (010) names of another version's report types; no source gives their
+    ' codes and no report sets them, so they take new values; report types are kept in a Byte, so from 201
+    ' (a snapshot of another type is refused as unknown).
+    FinancialReport = 201
+    FinancialSummary = 202
+    ARAnalysis = 203
+    FormB = 204
+    TransactionListing = 205
+    InfoRecordListing = 206
+    HospClaimsList = 207
+    PhySummary = 208
+    ProviderSummary = 209
+    CdmCodeLookup = 210
+    PlaybookListings = 211
+    TaskReport = 212
+    TaskApproval = 213
+    GeneralListing = 214
+    FileMaintenanceListing = 215
+    ClaimsListing = 216
+    SchedulingListing = 217
+    AppointmentListing = 218
+    ChargeListing = 219
+    PaymentListing = 220
+    AdjustmentListing = 221
+    BatchListing = 222
+    RecallListing = 223
+    ReferralListing = 224
+    EncounterListing = 225
+    StatementListing = 226
+    AlertSearch = 227
+    TCMDueDate = 228
+    AuditListing = 229
+    EligibilityListing = 230
+    DocumentListing = 231
+    WorkflowListing = 232
+    IcsListing = 233
 End Enum
 
 ' Data Integrity and Validation Reports
@@ -556,6 +592,11 @@ Public Enum DataIntegrityReportType
     mmDIReportHistory = 3
     mmDIReportMiscellaneous = 4
     mmDIReportNonHistory = 5
+    ' Another version's names (010 ReportDesigner): the charges report; the others have no source and take new values.
+    Charges = mmDIReportCharges
+    Encounters = 10001
+    Appointments = 10002
+    Persons = 10003
 End Enum
 
 ' Data Integrity Report Errors

@@ -148,6 +148,12 @@ Public Enum ReportTypeID As Byte
     ODADashboards = 117
     QueueReportAllPractices = 118
     OutcomesDataAggregation = 119
+    ' Another version's names (010 ReportDesigner): no source numbers them; unused Byte values (only
+    ' uniqueness matters).
+    ngAuditDoc = 243
+    ngTransStatsUserDefined = 244
+    ngCreatingTransStatusDoc = 245
+    ngTempChargeAudit = 246
 End Enum
 
 ''' <summary>

@@ -13,6 +13,26 @@ Public Enum ReportLevelOfDetail
     ' Another version's levels (184 ReportLibrary): none set yet, and a patient report.
     NotApplicable = 0
     Patient = 18401
+    ' The report designer's (010) names: the number in the name, or the level that 129 sets on the same
+    ' report; the others have no source and take new values (only uniqueness matters).
+    Level1 = RptLineItemDetail
+    Level2 = RptEncounterDetail
+    Level3 = RptAccountDetail
+    Level5 = RptChartDetail
+    lvlCharge = RptLineItemDetail
+    lvlEncounter = RptEncounterDetail
+    mkLevelDetail = RptEncounterDetail      ' 129: Aging Analysis By Encounter
+    mkLevelTransaction = RptAccountDetail   ' 129: Account Summary
+    mkLevelOneUp = RptAppointmentDetail     ' 129: Kept Appointments w/ No Charges
+    mkLevelSummary = 10001
+    Detail = 10002
+    Summary = 10003
+    Both = 10004
+    ngeRptDetailTransaction = 10005
+    ngeRptDetailPracticeTransaction = 10006
+    ngeRptDetailScheduler = 10007
+    ngeRptDetailSchedulerPractice = 10008
+    ngReportLevelTransaction = RptLineItemDetail    ' the transaction level (129: Payments)
 End Enum
 
 ''' <summary>

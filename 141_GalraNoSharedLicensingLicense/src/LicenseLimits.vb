@@ -217,6 +217,8 @@ Public Enum Product
     ngICSBarcodeEngine = 200012
     pImaging2 = 200013
     pPTEVB = 200014
+    ' Another version's names (010 ReportDesigner): no product above stands for it; a new value.
+    MaintenanceUtilities = 10001
 End Enum
 
 Public Enum LimitType
@@ -232,6 +234,10 @@ Public Enum LimitType
     ngPartTimeProvider
     ngWorkstation
     ngMidLevelProvider
+    ' Another version's names (010 ReportDesigner): the provider limit; the others have no source and take new values.
+    ProviderID = ngProvider
+    ProviderIDGalraNo = 10001
+    LookupValueGalraNo = 10002
 End Enum
 
 ''' <summary>

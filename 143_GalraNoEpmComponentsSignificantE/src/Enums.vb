@@ -325,6 +325,14 @@ Public Enum EventIDConstants
 	PrivacyNoticeModified = 9431
 	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
 	Encounters_Bill_Status = 200001
+    ' Another version's names (010 ReportDesigner): the deleted memorized report; the others have no source and take new
+    ' values (only uniqueness matters).
+    NGEPMMemorizedReportDeleted = mmMemorizedReportDeleted
+    ReportExported = 10001
+    ReportFilterLogEvent = 10002
+    EMRReportFilterLogEvent = 10003
+    egRptCriteriaChanged = 10004
+    mmPatientRecallReminder = 10005
 End Enum
 
 

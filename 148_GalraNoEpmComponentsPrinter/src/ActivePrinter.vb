@@ -345,6 +345,9 @@ L1:
         pdsPageSetup = 1
         ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
         Printer = pdsPrint
+        ' Another version's names (010 ReportDesigner): the print and the page setup dialogs.
+        ELSimplePrintDialog = pdsPrint
+        ELSetupDialog = pdsPageSetup
     End Enum
 
 #End Region

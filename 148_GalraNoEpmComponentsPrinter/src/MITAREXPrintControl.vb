@@ -2793,10 +2793,15 @@ NextCol:
     End Enum
     Public Enum NavBarSettings
         vpnbTop = 0
+        ' Another version's name (010 print preview): no navigation bar; a new value (only uniqueness matters).
+        pnbNone = 10001
     End Enum
     Public Enum OrientationSettings
         orPortrait = 0
         orLandscape = 1
+        ' Another version's names (010 report designer).
+        Portrait = orPortrait
+        Landscape = orLandscape
     End Enum
     Public Enum PrintDialogSettings
         pdPrint = 0
@@ -2807,6 +2812,10 @@ NextCol:
     Public Enum PrinterErrorSettings
         vperNone = 0
         vperDeviceIncapable = 1
+        ' Another version's names (010 print preview): a driver that lacks a feature is a device that cannot
+        ' do it; showing the message has no member above and takes a new value (only uniqueness matters).
+        pceDriverMissingFeature = vperDeviceIncapable
+        pceDisplayMessage = 10001
     End Enum
     Public Enum TableBorderSettings
         tbNone = 0
@@ -2866,6 +2875,9 @@ NextCol:
         taCenterMiddle = 2
         taCenterTop = 3
         taRightMiddle = 4
+        ' Another version's names (010 print preview): left and centre at the top.
+        taLeft = taLeftTop
+        taCenter = taCenterTop
     End Enum
 #End Region
 

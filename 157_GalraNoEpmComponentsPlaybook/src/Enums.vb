@@ -41,6 +41,19 @@ Public Enum StatusMsgCalls
     STATUS_MSG_TEXT = 200003
     StartClock = 200004
     StopClock = 200005
+    ' The report designer's (010) names: a text of the caller's, the loading message, or back to ready.
+    mmStatusMsgShow = mmStatusUser
+    SetStatus = mmStatusUser
+    epmINFO_STATUS = mmStatusUser
+    DefaultMsg = mmStatusUser
+    ngPlayBookStatusGenericLoading = mmStatusLoading
+    ngPlayBookStatusGenericFinished = mmStatusReady
+    ngStatusRemove = mmStatusReady
+    mmRemoveMsg = mmStatusReady
+    epmClear_STATUS = mmStatusReady
+    Kill = mmStatusReady
+    MMSB_setReady = mmStatusReady
+    MMSB_setNormal = mmStatusReady
 End Enum
 ''' <summary>
 ''' Message codes that modules send each other, matched by their numeric value. The members are not
@@ -337,6 +350,35 @@ Public Enum QBCalls
     cmPBCallGalraNo_Message_Refresh_Preferences = 200010
     mmSetNewDefaultPrinter = 200011
     mmdefaultUserPrefsClosed = 200012
+    ' Another version's names (010 ReportDesigner): calls no receiver here handles; new values (only uniqueness matters).
+    Close = 10001
+    MMCheckMessage = 10002
+    QBCmdAssignTask = 10003
+    QBCmdAuditMemorizedRpt = 10004
+    QBCmdAuditMemorizedRptNew = 10005
+    QBCmdEnableTransShowSuperbills = 10006
+    QBCmdFlow = 10007
+    QBCmdLast = 10008
+    QBCmdNextPrevBtnClick = 10009
+    QBCmdOpenCDRWizFromTransStats = 10010
+    QBCmdPreviewAnesAuditDoc = 10011
+    QBCmdSelectForm = 10012
+    SQLReportsPR = 10013
+    StandardPR = 10014
+    TimerEnabled = 10015
+    mmCloseHostedApplications = 10016
+    ngBringBackToFront_JobDetail = 10017
+    ngBringBackToFront_StatementRunReport = 10018
+    ngEMRRetrieveReportOptions = 10019
+    ngEnableOrDisableButtons = 10020
+    ngEscapeKey = 10021
+    ngJobCodeSelectionChangedInClaimsFirstDegree = 10022
+    ngLoadEncounterCompleted = 10023
+    ngLoadWaitListCompleted = 10024
+    ngPassJobCodeSelectionInUserPreferencesHistory = 10025
+    ngStoreNextFlow = 10026
+    ngloadExternalIDCompleted = 10027
+    qbRefreshMenuItems = 10028
 End Enum
 
 ''' <summary>

@@ -5,4 +5,9 @@ Option Explicit On
 Public Enum Modes
     mmData
     mmHeader
+    ' Another version's names (010 ReportDesigner): the designer's data cells and its header.
+    talbeTraExcelDesigner = mmData
+    ngShowAllCells = mmData
+    ngShowCellsWithData = mmData
+    talbeTraExcelHeader = mmHeader
 End Enum

@@ -119,6 +119,20 @@ Public Class BelraVo
   Public Const TT_MARKETING_PLAN As Byte = 67
   Public Const TT_REASON_CODE_SUBGROUPING1 As Byte = 74
   Public Const TT_REASON_CODE_SUBGROUPING2 As Byte = 75
+  ' Another version's names (010 ReportDesigner): the service item, reason code and practice tables; the
+  ' filter tables and the others have no 134 code and take unused ones (only uniqueness matters).
+  Public Const TT_PRACTCD As Byte = 6
+  Public Const TT_SERVICE_ITEMS As Byte = 14
+  Public Const TT_REASON_CODES As Byte = 45
+  Public Const TT_FILTER As Byte = 210
+  Public Const TT_FILTER_SUB1 As Byte = 211
+  Public Const TT_FILTER_SUB2 As Byte = 212
+  Public Const TT_FILTER_SUB3 As Byte = 213
+  Public Const TT_FILTER_MBR As Byte = 214
+  Public Const TT_FILTER_BILLING As Byte = 215
+  Public Const TT_ADDENDUMS_FILTER As Byte = 216
+  Public Const TT_SERVICE_ITEMS_SUB2 As Byte = 217
+  Public Const TT_LANGUAGE_LIBRARY As Byte = 218
 
 
 End Class

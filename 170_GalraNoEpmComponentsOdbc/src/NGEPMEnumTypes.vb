@@ -52,6 +52,8 @@ Public Enum DBMSList
   os400 = ngOracle
     ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
     mmOracle = ngOracle
+    ' Another version's names (010 ReportDesigner): no source gives its number; a new value (only uniqueness matters).
+    MySQL = 10001
 End Enum
 ''' <summary>
 ''' How a request reaches the database (MITAREXTransType.DBSys); 0 is the plain ODBC path that Init sets.

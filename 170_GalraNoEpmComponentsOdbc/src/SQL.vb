@@ -582,6 +582,15 @@ Public Enum TransTypeFormat
     Dollar = mmFormatMoney
     ' Preferences (200): the budget tab's number columns.
     Number = mmFormatInt
+    ' Another version's names (010 ReportDesigner): text, a date, a date with its time of day, and a
+    ' user's name first and last.
+    ngTransFormatNone = mmFormatText
+    General = mmFormatText
+    DBCode = mmFormatText
+    ATSDate = mmFormatDate
+    DBDateTime = MMFormatDateTime
+    ngTransFormatDateTOD = MMFormatDateTime
+    ngTransFormatUserFirstLastFI = mmFormatFirstLastName
 End Enum
 
 'Sets the type of signature format that is to be used.
@@ -687,6 +696,8 @@ Public Enum SignatureFormat
     ssOverwrite = -200015
     tiSIG = -200016
     xlSignatureNTUser = -200017
+    ' Another version's names (010 ReportDesigner): no source gives its number; a new value (only uniqueness matters).
+    ngSignatureFormatUserLastFI = -10001
 End Enum
 
 ''' <summary>

@@ -12,6 +12,14 @@ Public Class ZALRONIXReports : Inherits KeyedCollectionBase
         Detail = 1
         Summary = 2
         SummaryDetail = 3
+        ' Another version's names (010 ReportDesigner): report types that no source numbers; new values (only uniqueness matters).
+        zalroNixProblemListReport = 10001
+        zalroNixOrdersReport = 10002
+        zalroNixPatientChartReport = 10003
+        modJobListing = 10004
+        FlowSheet = 10005
+        ngEMRSummaryRpt = 10006
+        ngrptStagingEMR = 10007
     End Enum
 
     Dim meGlobalReportType As GlobalReportType

@@ -849,6 +849,10 @@ ErrHandler:
         RptRun = 1
         RptModify = 2
         RptSave = 3
+        ' Another version's names (010 ReportDesigner).
+        ngeAllowRpt = RptRun
+        ngeModify = RptModify
+        ngeSave = RptSave
     End Enum
 
 End Class

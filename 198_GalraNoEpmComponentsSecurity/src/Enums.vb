@@ -400,6 +400,54 @@ Public Enum PermPosOperation
     mmSignDocPref = 200013
     mmTrashPref = 200014
     mmWebServicesPref = 200015
+    ' Rights the report designer (010) checks under another version's names: memorizing a report and
+    ' keeping system reports are the rights above; no operation above stands for the others, so they
+    ' take new values and stay refused until granted.
+    ngPermPosOpReportMemorized = ngMemorizedReportsSecure
+    MaintainSystemReports = ngMemorizedSystemLevelReportsSecure
+    ARFromTaskDetails = 10001
+    BaseFilesViewPracticeProfile = 10002
+    CDMCodesFromTaskDetails = 10003
+    ClientViewPracticeInformation = 10004
+    FinancialReferredFromTaskDetails = 10005
+    HospClaimsListFromTaskDetails = 10006
+    IRListingFromTaskDetails = 10007
+    OwnerSaveReportSnapShot = 10008
+    PayerLocationFromTaskDetails = 10009
+    PermPosCopyMultiReportsType = 10010
+    PermPosSystemFormsMaintenance = 10011
+    PhyClaimFromTaskDetails = 10012
+    ProviderSummaryFromTaskDetails = 10013
+    QualityCheckView = 10014
+    ReportsPrint = 10015
+    ReportsView = 10016
+    ReportsViewGeneralLedgerTransfers = 10017
+    ReportsViewInvestmentEarnings = 10018
+    ReportsViewReportDesigner = 10019
+    SaveData = 10020
+    TaskApprovalFromTaskDetails = 10021
+    TaskDetailsFromTaskDetails = 10022
+    TransListingFromTaskDetails = 10023
+    WorksheetView = 10024
+    ngPrintAnesthesiaConcurrencyAudit = 10025
+    ' Another version's names (010 ReportDesigner): the report list's rights by their numbers, and the
+    ' report copy's rights, which it asks for the same report types as the list's delete check.
+    Operation_128 = ngATBReportSecure
+    Operation_130 = ngReportsAcctsRecSecure
+    Operation_131 = ngReportsSchedulingSecure
+    Operation_133 = ngReportsDailySecure
+    Operation_134 = ngReportsMonthlySecure
+    Operation_136 = ngReportsSystemEvalSecure
+    Operation_214 = ngReportsTasksSecure
+    Operation_646 = ngReportsICSSecure
+    Operation_807 = ngReportsHealthCenter
+    epo1Modify = ngATBReportSecure
+    epo3Export = ngReportsAcctsRecSecure
+    epo4Duplicate = ngReportsSchedulingSecure
+    epo6Modify = ngReportsDailySecure
+    epo7Modify = ngReportsMonthlySecure
+    epo9Modify = ngReportsSystemEvalSecure
+    epo9Toolbar = ngReportsTasksSecure
 End Enum
 
 ''' <summary>
@@ -750,4 +798,6 @@ Public Enum PermPosModule
     subPM = 9414
     ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
     mmUserPreferences = ngUserPreferenceSecure
+    ' Another version's names (010 ReportDesigner): no module above stands for it; a new value, refused until granted.
+    ngReportTasks = 10001
 End Enum

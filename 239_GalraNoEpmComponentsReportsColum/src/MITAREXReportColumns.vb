@@ -226,6 +226,8 @@
         OrOr = SQL_OR
         OR_ = SQL_OR
         NotAndNot = SQL_NO
+        ' Another version's names (010 ReportDesigner).
+        cSQL_AND = SQL_AND
     End Enum
 
 

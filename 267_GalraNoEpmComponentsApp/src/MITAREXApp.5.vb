@@ -1570,6 +1570,11 @@ Public Enum EnterprisePreferenceKeyID
 	WorkPhoneExtnRequired = 200547
 	WorkPhoneRequired = 200548
 	ZipRequired = 200549
+	' Another version's names (010 ReportDesigner): the provider and location subgrouping labels.
+	Provider_SubGroup1 = mmEntProviderSubgrouping1
+	Provider_SubGroup2 = mmEntProviderSubgrouping2
+	Location_SubGroup1 = mmEntLocationSubgrouping1
+	Location_SubGroup2 = mmEntLocationSubgrouping2
 End Enum
 
 ''' <summary>

@@ -1988,4 +1988,17 @@ Public Enum PreferenceKeyID As Integer
     ' The system constants group the practice preferences (200) read as SystemConstants.<key>: SystemConstants names the group, not a key, and the key reads as the member after it.
     SystemConstants = 200101
     SocSecNoMask = 200102
+    ' The report designer's (010) settings, which no source numbers: new keys from 010001, as the other
+    ' parts number theirs (only uniqueness matters; no such row is stored, so each reads as unset).
+    LargeReportsFloor = 10001
+    LargeReportsBypass = 10002
+    GCARFRMainTitleKey = 10003
+    GCARFRTargetEncInfoKey = 10004
+    GCARFRRptTypeKey = 10005
+    GCARFRPracticeTitleKey = 10006
+    GCARFRDateTimeKey = 10007
+    ngPrefSecurityOff = 10008
+    ngPrefRptShowNoSecurity = 10009
+    ngpJobDetailGenerateTimeOfService = 10010
+    SPFReportAnestheiaConcurrencyAuditProviderID = 10011
 End Enum
