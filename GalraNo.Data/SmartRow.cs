@@ -20,6 +20,12 @@ namespace GalraNo.Data
             get { return m_Row; }
         }
 
+        /// <summary>Marks the row deleted; the table's Update deletes it from the database.</summary>
+        public void Delete()
+        {
+            m_Row.Delete();
+        }
+
         public SmartValue this[string column]
         {
             get { return new SmartValue(m_Row[column]); }

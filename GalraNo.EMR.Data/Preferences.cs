@@ -57,6 +57,18 @@ namespace GalraNo.EMR.Data
             {
                 public static readonly PrefKey erx_validate_with_api = new PrefKey("ePrescribing", "erx_validate_with_api");
                 public static readonly PrefKey internal_pharmacy = new PrefKey("ePrescribing", "internal_pharmacy");
+                public static readonly PrefKey allow_non_numeric_qty = new PrefKey("ePrescribing", "allow_non_numeric_qty");
+            }
+
+            /// <summary>The fax preferences (142): queue folder, cover page file, area code rules, cover page switches.</summary>
+            public static class Fax
+            {
+                public static readonly PrefKey FAX_QUEUE = new PrefKey("Fax", "FAX_QUEUE");
+                public static readonly PrefKey FAX_COVERPAGE_FNAME = new PrefKey("Fax", "FAX_COVERPAGE_FNAME");
+                public static readonly PrefKey FAX_AREACODE_RULES = new PrefKey("Fax", "FAX_AREACODE_RULES");
+                public static readonly PrefKey FAX_ENABLE_COVERPAGE = new PrefKey("Fax", "FAX_ENABLE_COVERPAGE");
+                public static readonly PrefKey FAX_REQUIRE_COVERPAGE = new PrefKey("Fax", "FAX_REQUIRE_COVERPAGE");
+                public static readonly PrefKey FAX_SEND_COVERPAGE = new PrefKey("Fax", "FAX_SEND_COVERPAGE");
             }
 
             public static class PatientEducation
@@ -66,6 +78,28 @@ namespace GalraNo.EMR.Data
                 public static readonly PrefKey WebUrl = new PrefKey("PatientEducation", "WebUrl");
                 public static readonly PrefKey ContentPath = new PrefKey("PatientEducation", "ContentPath");
                 public static readonly PrefKey ServerPath = new PrefKey("PatientEducation", "ServerPath");
+            }
+        }
+
+        /// <summary>The value of the preference for this user, or defaultValue when none is set.</summary>
+        public string Value(PrefKey key, string defaultValue)
+        {
+            string value = Value(key);
+            return value.Length == 0 ? defaultValue : value;
+        }
+
+        /// <summary>The value of the preference of that id for this user ("" when none is set).</summary>
+        public string Value(int preferenceId)
+        {
+            int userId;
+            if (!int.TryParse(m_userId, out userId))
+                userId = -1;
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                SmartValue value = client.ExecuteSmartValue("SELECT preference_value FROM preference_list WHERE preference_id = @preference_id "
+                    + "AND user_id IN (@user_id, -1) ORDER BY user_id DESC",
+                    new SmartParam("@preference_id", preferenceId), new SmartParam("@user_id", userId));
+                return value == null || value.IsNull ? string.Empty : value.ToString();
             }
         }
 

@@ -16,6 +16,12 @@ namespace GalraNo.EMR.Data
         public string Zip { get; set; }
         public string AddressLine2 { get; set; }
         public string Phone { get; set; }
+        public string PhoneExt { get; set; }
+        public string Fax { get; set; }
+        public string FaxExtras { get; set; }
+        public string PracticeName { get; set; }
+        /// <summary>The practice name a search looks for.</summary>
+        public string ReferPracticeName { get; set; }
         public string EmailAddress { get; set; }
         public string DeaNbr { get; set; }
         public string StateLicenseNumber { get; set; }

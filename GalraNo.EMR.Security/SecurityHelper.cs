@@ -37,6 +37,12 @@ namespace GalraNo.EMR.Security
         public const int IDDMR_ALERTS = 900001;
         public const int IDDMR_ALLERGIES = 900002;
         public const int IDDMR_DATA_NOTIFICATION = 900003;
+        // Operations the diagnosis search dialogs (142) check; no source gives their numbers, so each takes a new one.
+        public const int IDDMR_ADD_USER_SYNONYM = 900101;
+        public const int IDDMR_ADD_PRACTICE_SYNONYM = 900102;
+        public const int IDDMR_ADD_USER_SNOMED_SYNONYM = 900103;
+        public const int IDDMR_ADD_PRACTICE_SNOMED_SYNONYM = 900104;
+        public const int IDDMR_PHARMACY = 900105;
 
         /// <summary>The signed-in user's token.</summary>
         public static IUserAccessToken Instance { get; set; }

@@ -119,6 +119,15 @@ namespace GalraNo.Erx
             return string.Empty;
         }
 
+        /// <summary>The first number of the given type in the list ("" when there is none).</summary>
+        public static string GetContactNumber(List<ContactNumber> numbers, enumSureScriptsCNType type)
+        {
+            if (numbers == null) return string.Empty;
+            foreach (ContactNumber number in numbers)
+                if (number.Type == type) return number.Number ?? string.Empty;
+            return string.Empty;
+        }
+
         /// <summary>The id part of a mailbox address: "mailto:1234567.ncpdp@surescripts.com" gives "1234567".</summary>
         public static string GetIDFromEMail(string address)
         {
@@ -160,6 +169,12 @@ namespace GalraNo.Erx
             string s;
             if (descriptionCode != null && ErrorDescriptions.TryGetValue(descriptionCode, out s)) return s;
             return string.Format(CultureInfo.CurrentCulture, "Unknown error code {0}", descriptionCode);
+        }
+
+        /// <summary>Shows a message to the user with an OK button and the given icon.</summary>
+        public static System.Windows.Forms.DialogResult ShowMessageBox(string text, string caption, System.Windows.Forms.MessageBoxIcon icon)
+        {
+            return System.Windows.Forms.MessageBox.Show(text, caption, System.Windows.Forms.MessageBoxButtons.OK, icon);
         }
 
         public static void CatchHandler(Exception ex, string where)

@@ -56,7 +56,7 @@ CREATE TABLE IF NOT EXISTS patient_diagnosis (
     enc_id                     varchar(36),
     icd9cm_code_id             varchar(10),
     diagnosis_code_id          varchar(10),
-    diagnosis_code_lib_id      integer,
+    diagnosis_code_lib_id      uuid,
     description                varchar(255),
     user_description           varchar(255),
     note                       varchar(2000),
@@ -65,8 +65,8 @@ CREATE TABLE IF NOT EXISTS patient_diagnosis (
     date_resolved              varchar(8),
     chronic_ind                char(1),
     dx_priority                integer,
-    status_id                  integer,
-    severity_id                integer,
+    status_id                  uuid,
+    severity_id                uuid,
     recorded_elsewhere_ind     char(1),
     recorded_elsewhere_source  varchar(100),
     ng_hcc_id                  varchar(10),
@@ -78,8 +78,8 @@ CREATE TABLE IF NOT EXISTS patient_diagnosis (
     modify_timestamp           timestamp
 );
 
-CREATE TABLE IF NOT EXISTS diagnosis_status_mstr (status_id integer NOT NULL PRIMARY KEY, description varchar(60));
-CREATE TABLE IF NOT EXISTS diagnosis_severity_mstr (severity_id integer NOT NULL PRIMARY KEY, description varchar(60));
+CREATE TABLE IF NOT EXISTS diagnosis_status_mstr (status_id varchar(36) NOT NULL PRIMARY KEY, description varchar(60));
+CREATE TABLE IF NOT EXISTS diagnosis_severity_mstr (severity_id varchar(36) NOT NULL PRIMARY KEY, description varchar(60));
 CREATE TABLE IF NOT EXISTS problem_status_mstr (status_id varchar(10) NOT NULL PRIMARY KEY, description varchar(60));
 
 CREATE TABLE IF NOT EXISTS icd_hcc_xref (
@@ -113,7 +113,7 @@ CREATE TABLE IF NOT EXISTS patient_problems (
     last_addressed             varchar(8),
     chronic_ind                char(1),
     secondary_condition_ind    char(1),
-    clinical_status_id         integer,
+    clinical_status_id         uuid,
     problem_status_id          varchar(10),
     side_id                    varchar(10),
     site                       varchar(100),

@@ -8,7 +8,6 @@ using GalraNo.EMR.Data.Common;
 using GalraNo.EMR.Data.Medication.Preference;
 using GalraNo.EMR.Security;
 using GalraNo.Shared.UserSecurity;
-using GalraNo.UI.Controls;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -1125,7 +1124,7 @@ namespace GalraNo.Dialogs
                     }
                 }
 
-                Image imgIndicatorImage = Properties.Resources.Empty;
+                Bitmap imgIndicatorImage = Properties.Resources.Empty;
                 if (this.m_isHccEnabled)
                 {
 

@@ -23,7 +23,7 @@ namespace GalraNo.Dialogs
     /// SetupColumns is a contract with SelectedDiagnoses, btnAddToCart_Click and
     /// CreateDiagnosisDataObject.
     /// </summary>
-    public class MultiSelectIcdSearchForm : IcdSearchForm
+    public partial class MultiSelectIcdSearchForm : IcdSearchForm
     {
         /// <summary>
         /// single selection is not supported in the multi-select form
@@ -1099,7 +1099,7 @@ namespace GalraNo.Dialogs
             
             data.Description = row.Cells[11].Value.ToString();
             // The onset date is taken from the encounter date, not from today.
-            data.DateOnsetSympt = new GalraNo.Core.NGValue((DateTime)m_EncounterDate).GetNGDate();
+            data.DateOnsetSympt = new GalraNo.Core.NGValue((DateTime)m_EncounterDate).GetDateInyyyyMMdd();
             data.DateDiagnosed = string.Empty;
             data.DateResolved = string.Empty;
             data.LocationId = mLocationId;

@@ -576,9 +576,9 @@ namespace GalraNo.Dialogs
 
             // Onset is the encounter date when one was given, otherwise today's date.
             if (m_EncounterDate != null)
-                data.DateOnset = new NGValue(m_EncounterDate.Value).GetNGDate();
+                data.DateOnset = new NGValue(m_EncounterDate.Value).GetDateInyyyyMMdd();
             else
-                data.DateOnset = new NGValue(DateTime.Today).GetNGDate();
+                data.DateOnset = new NGValue(DateTime.Today).GetDateInyyyyMMdd();
 
             data.DateResolved = string.Empty;
             data.ResolvedReason = string.Empty;

@@ -458,6 +458,11 @@ namespace GalraNo.Dialogs
 
 		INSERT,
 
-		DELETE
+		DELETE,
+
+		// The names the user-defined medication form uses for the same actions.
+		Modify = UPDATE,
+		Add = INSERT,
+		Delete = DELETE
 	}
 }

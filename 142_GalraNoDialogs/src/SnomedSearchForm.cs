@@ -7,7 +7,6 @@ using System.Web.Services.Protocols;
 using Infragistics.Win.UltraWinTree;
 using System.Web.Services;
 using System.Data.SqlClient;
-using GalraNo.DataAccess.DataObjects;
 using GalraNo.EMR.Security;
 using GalraNo.Shared.UserSecurity;
 

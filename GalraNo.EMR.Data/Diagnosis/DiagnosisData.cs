@@ -15,7 +15,7 @@ namespace GalraNo.EMR.Data.Diagnosis
         string EncId { get; set; }
         string Icd9cmCodeId { get; set; }
         string DiagnosisCodeId { get; set; }
-        int DiagnosisCodeLibId { get; set; }
+        Guid DiagnosisCodeLibId { get; set; }
         string Description { get; set; }
         string UserDescription { get; set; }
         string Note { get; set; }
@@ -24,12 +24,25 @@ namespace GalraNo.EMR.Data.Diagnosis
         string DateResolved { get; set; }
         string ChronicIndicator { get; set; }
         int DxPriority { get; set; }
-        int StatusId { get; set; }
-        int SeverityId { get; set; }
+        Guid StatusId { get; set; }
+        Guid SeverityId { get; set; }
         string RecordedElsewhereIndicator { get; set; }
         string RecordedElsewhereSource { get; set; }
         string NgHccId { get; set; }
         string NgRxHccId { get; set; }
+        DateTime EncTimestamp { get; set; }
+        int EncTimestampTimeZone { get; set; }
+        string HccId { get; set; }
+        string HccDescription { get; set; }
+        double HccInstCoefficient { get; set; }
+        double HccCommCoefficient { get; set; }
+        string RxHccId { get; set; }
+        string RxHccDescription { get; set; }
+        double RxHccInstCoefficient { get; set; }
+        double RxHccLiCoefficient { get; set; }
+        double RxHccLiGerCoefficient { get; set; }
+        double RxHccNliCoefficient { get; set; }
+        double RxHccNliGerCoefficient { get; set; }
         string OldUniqId { get; set; }
         int CreatedBy { get; set; }
         DateTime CreateTimestamp { get; set; }
@@ -50,7 +63,7 @@ namespace GalraNo.EMR.Data.Diagnosis
         public string EncId { get; set; }
         public string Icd9cmCodeId { get; set; }
         public string DiagnosisCodeId { get; set; }
-        public int DiagnosisCodeLibId { get; set; }
+        public Guid DiagnosisCodeLibId { get; set; }
         public string Description { get; set; }
         public string UserDescription { get; set; }
         public string Note { get; set; }
@@ -59,12 +72,25 @@ namespace GalraNo.EMR.Data.Diagnosis
         public string DateResolved { get; set; }
         public string ChronicIndicator { get; set; }
         public int DxPriority { get; set; }
-        public int StatusId { get; set; }
-        public int SeverityId { get; set; }
+        public Guid StatusId { get; set; }
+        public Guid SeverityId { get; set; }
         public string RecordedElsewhereIndicator { get; set; }
         public string RecordedElsewhereSource { get; set; }
         public string NgHccId { get; set; }
         public string NgRxHccId { get; set; }
+        public DateTime EncTimestamp { get; set; }
+        public int EncTimestampTimeZone { get; set; }
+        public string HccId { get; set; }
+        public string HccDescription { get; set; }
+        public double HccInstCoefficient { get; set; }
+        public double HccCommCoefficient { get; set; }
+        public string RxHccId { get; set; }
+        public string RxHccDescription { get; set; }
+        public double RxHccInstCoefficient { get; set; }
+        public double RxHccLiCoefficient { get; set; }
+        public double RxHccLiGerCoefficient { get; set; }
+        public double RxHccNliCoefficient { get; set; }
+        public double RxHccNliGerCoefficient { get; set; }
         public string OldUniqId { get; set; }
         public int CreatedBy { get; set; }
         public DateTime CreateTimestamp { get; set; }
@@ -91,13 +117,13 @@ namespace GalraNo.EMR.Data.Diagnosis
         string LastAddressed { get; set; }
         string ChronicIndicator { get; set; }
         string SecondaryConditionIndicator { get; set; }
-        int ClinicalStatusId { get; set; }
+        Guid ClinicalStatusId { get; set; }
         string ProblemStatusId { get; set; }
         string SideId { get; set; }
         string Site { get; set; }
         string RecordedElsewhereIndicator { get; set; }
         string RecordedElsewhereSource { get; set; }
-        int ResolvedBy { get; set; }
+        int? ResolvedBy { get; set; }
         string ResolvedReason { get; set; }
         int DeleteIndicator { get; set; }
         int CreatedBy { get; set; }
@@ -124,13 +150,13 @@ namespace GalraNo.EMR.Data.Diagnosis
         public string LastAddressed { get; set; }
         public string ChronicIndicator { get; set; }
         public string SecondaryConditionIndicator { get; set; }
-        public int ClinicalStatusId { get; set; }
+        public Guid ClinicalStatusId { get; set; }
         public string ProblemStatusId { get; set; }
         public string SideId { get; set; }
         public string Site { get; set; }
         public string RecordedElsewhereIndicator { get; set; }
         public string RecordedElsewhereSource { get; set; }
-        public int ResolvedBy { get; set; }
+        public int? ResolvedBy { get; set; }
         public string ResolvedReason { get; set; }
         public int DeleteIndicator { get; set; }
         public int CreatedBy { get; set; }

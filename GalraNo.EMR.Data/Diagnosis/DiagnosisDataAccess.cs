@@ -150,7 +150,7 @@ namespace GalraNo.EMR.Data.Diagnosis
             d.EncId = row["enc_id"].GetString();
             d.Icd9cmCodeId = row["icd9cm_code_id"].GetString();
             d.DiagnosisCodeId = row["diagnosis_code_id"].GetString();
-            d.DiagnosisCodeLibId = row["diagnosis_code_lib_id"].GetInt32Safe();
+            d.DiagnosisCodeLibId = row["diagnosis_code_lib_id"].GetSysGuidSafe();
             d.Description = row["description"].GetString();
             d.UserDescription = row["user_description"].GetString();
             d.Note = row["note"].GetString();
@@ -159,8 +159,8 @@ namespace GalraNo.EMR.Data.Diagnosis
             d.DateResolved = row["date_resolved"].GetString();
             d.ChronicIndicator = row["chronic_ind"].GetString();
             d.DxPriority = row["dx_priority"].GetInt32Safe();
-            d.StatusId = row["status_id"].GetInt32Safe();
-            d.SeverityId = row["severity_id"].GetInt32Safe();
+            d.StatusId = row["status_id"].GetSysGuidSafe();
+            d.SeverityId = row["severity_id"].GetSysGuidSafe();
             d.RecordedElsewhereIndicator = row["recorded_elsewhere_ind"].GetString();
             d.RecordedElsewhereSource = row["recorded_elsewhere_source"].GetString();
             d.NgHccId = row["ng_hcc_id"].GetString();
@@ -181,12 +181,12 @@ namespace GalraNo.EMR.Data.Diagnosis
 
         public string GetStatusById(string id)
         {
-            return Scalar("SELECT description FROM diagnosis_status_mstr WHERE status_id = @id", new SmartParam("@id", int.Parse(id)));
+            return Scalar("SELECT description FROM diagnosis_status_mstr WHERE status_id = @id", new SmartParam("@id", id));
         }
 
         public string GetSeverityById(string id)
         {
-            return Scalar("SELECT description FROM diagnosis_severity_mstr WHERE severity_id = @id", new SmartParam("@id", int.Parse(id)));
+            return Scalar("SELECT description FROM diagnosis_severity_mstr WHERE severity_id = @id", new SmartParam("@id", id));
         }
 
         /// <summary>The HCC (hcc_type 'HCC') or RxHCC ('RXHCC') category of the ICD code valid on that date (icd_hcc_xref).</summary>

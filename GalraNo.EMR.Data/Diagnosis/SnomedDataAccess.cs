@@ -155,13 +155,13 @@ namespace GalraNo.EMR.Data.Diagnosis
             d.LastAddressed = row["last_addressed"].GetString();
             d.ChronicIndicator = row["chronic_ind"].GetString();
             d.SecondaryConditionIndicator = row["secondary_condition_ind"].GetString();
-            d.ClinicalStatusId = row["clinical_status_id"].GetInt32Safe();
+            d.ClinicalStatusId = row["clinical_status_id"].GetSysGuidSafe();
             d.ProblemStatusId = row["problem_status_id"].GetString();
             d.SideId = row["side_id"].GetString();
             d.Site = row["site"].GetString();
             d.RecordedElsewhereIndicator = row["recorded_elsewhere_ind"].GetString();
             d.RecordedElsewhereSource = row["recorded_elsewhere_source"].GetString();
-            d.ResolvedBy = row["resolved_by"].GetInt32Safe();
+            d.ResolvedBy = row["resolved_by"].GetNullableInt32();
             d.ResolvedReason = row["resolved_reason"].GetString();
             d.DeleteIndicator = row["delete_ind"].GetInt32Safe();
             d.CreatedBy = row["created_by"].GetInt32Safe();
@@ -238,6 +238,16 @@ namespace GalraNo.EMR.Data.Diagnosis
         public int DeleteSnomedConceptFromTracked(ISnomedData concept, int userId)
         {
             return Execute("DELETE FROM patient_problems_tracked WHERE problem_id = @problem_id", new SmartParam("@problem_id", concept.Id));
+        }
+
+        /// <summary>Maps the SNOMED concept to the ICD code (snomed_icd_xref), replacing the concept's earlier map to that code.</summary>
+        public int AddSnomedToIcdXRef(string conceptId, string icdCode, string description)
+        {
+            Execute("DELETE FROM snomed_icd_xref WHERE concept_id = @concept_id AND icd_code = @icd_code",
+                new SmartParam("@concept_id", conceptId ?? string.Empty), new SmartParam("@icd_code", icdCode ?? string.Empty));
+            return Execute("INSERT INTO snomed_icd_xref (concept_id, icd_code, description, create_timestamp) VALUES (@concept_id, @icd_code, @description, CURRENT_TIMESTAMP)",
+                new SmartParam("@concept_id", conceptId ?? string.Empty), new SmartParam("@icd_code", icdCode ?? string.Empty),
+                new SmartParam("@description", description ?? string.Empty));
         }
     }
 

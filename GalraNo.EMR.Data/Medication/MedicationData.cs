@@ -5,7 +5,7 @@ using System.Collections.Generic;
 namespace GalraNo.EMR.Data.Medication
 {
     /// <summary>A prescribed medication: what an e-coupon request sends and the coupons it gets back.</summary>
-    public class MedicationData
+    public partial class MedicationData
     {
         public Guid Id { get; set; }
         public string LocationId { get; set; }

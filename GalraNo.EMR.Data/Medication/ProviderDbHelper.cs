@@ -5,7 +5,7 @@ using GalraNo.Data;
 namespace GalraNo.EMR.Data.Medication
 {
     /// <summary>Provider and practice look-ups for prescriptions (provider_mstr, provider_practice_mstr, practice).</summary>
-    public class ProviderDbHelper
+    public partial class ProviderDbHelper
     {
         private const string C_PROVIDER_SELECT =
             "SELECT pm.provider_id, p.enterprise_id, ppm.practice_id, pm.national_provider_id, pm.taxonomy_code, "

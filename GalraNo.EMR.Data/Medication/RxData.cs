@@ -200,6 +200,54 @@ namespace GalraNo.EMR.Data.Medication
         public string PharmacyModel { get; set; } = string.Empty;
         /// <summary>The placeholder for a patient with no pharmacy.</summary>
         public bool IsBlank { get; set; }
+        /// <summary>"Y" when the pharmacy is hidden (pharmacy_mstr.delete_ind).</summary>
+        public string DeleteInd { get; set; } = "N";
+        // The SureScripts directory's data of an e-prescribing pharmacy (erx_pharmacy).
+        public DateTime EnrollDate { get; set; }
+        public DateTime UnEnrollDate { get; set; }
+        public string PartnerAccount { get; set; } = string.Empty;
+        public string ServiceLevel { get; set; } = string.Empty;
+        public string StoreNumber { get; set; } = string.Empty;
+        public string PharmacyNetwork { get; set; } = string.Empty;
+        public string SpecialtyIndicator { get; set; } = string.Empty;
+        public string LongTermCareIndicator { get; set; } = string.Empty;
+
+        /// <summary>
+        /// Whether two records are the same pharmacy: the same NCPDP id when both have one, else the
+        /// same phone number (its digits) at the same five-digit zip code.
+        /// </summary>
+        public static bool MatchPharmacies(PharmacyData first, PharmacyData second)
+        {
+            if (first == null || second == null)
+                return false;
+            if (!string.IsNullOrEmpty(first.NCPDPID) && !string.IsNullOrEmpty(second.NCPDPID))
+                return string.Equals(first.NCPDPID.Trim(), second.NCPDPID.Trim(), StringComparison.OrdinalIgnoreCase);
+            string phone = Digits(first.Phone);
+            return phone.Length > 0 && phone == Digits(second.Phone) && Zip5(first.Zip) == Zip5(second.Zip);
+        }
+
+        private static string Digits(string text)
+        {
+            System.Text.StringBuilder digits = new System.Text.StringBuilder();
+            foreach (char c in text ?? string.Empty)
+                if (char.IsDigit(c)) digits.Append(c);
+            return digits.ToString();
+        }
+
+        private static string Zip5(string zip)
+        {
+            string z = (zip ?? string.Empty).Trim();
+            return z.Length > 5 ? z.Substring(0, 5) : z;
+        }
+
+        /// <summary>Which of a patient's default pharmacies a pharmacy is.</summary>
+        public enum DefaultPharmacyTypeEnum
+        {
+            None,
+            Retail,
+            Other,
+            MailOrder
+        }
     }
 
     /// <summary>The two pharmacies of a patient (first and second choice).</summary>
@@ -207,12 +255,34 @@ namespace GalraNo.EMR.Data.Medication
     {
         public string PharmacyId1 { get; set; }
         public string PharmacyId2 { get; set; }
+        public string PharmacyIdMailOrder { get; set; }
     }
 
     public interface IPharmacyDataDbHelper
     {
         PharmacyData GetPharmacyMasterEntry(string pharmacyId);
         PharmacyData GetErxPharmacyDataByNCPDP(string ncpdpId);
+        List<PharmacyData> GetFilteredPharmacyMasterEntries(GalraNo.EMR.Data.Common.DestinationPharmacySearchParams searchParams);
+        List<PharmacyData> GetMappedPharmacyMasterEntries();
+        List<PharmacyData> GetUnmappedPharmacyMasterEntries();
+        List<PharmacyData> GetAllErxPharmacyData();
+        List<PharmacyData> GetMappedErxPharmacyData();
+        List<PharmacyData> GetUnmappedErxPharmacyData();
+        PharmacyData GetMappedSystemPharmacyFromErxPharmacy(PharmacyData erxPharmacy);
+        PharmacyData GetMappedErxPharmacyFromSystemPharmacy(PharmacyData systemPharmacy);
+        bool UpsertErxPharmacyRecord(PharmacyData erxPharmacy, int userId);
+        Guid AddNewPharmacyToSystem(PharmacyData erxPharmacy, int userId);
+        bool AddPharmacyMap(PharmacyData erxPharmacy, Guid pharmacyId, int userId);
+        bool RemovePharmacyMap(string ncpdpId);
+        bool UnhidePharmacy(PharmacyData systemPharmacy, int userId);
+        bool UnhideAndMapPharmacy(PharmacyData erxPharmacy, int userId);
+    }
+
+    /// <summary>A pharmacy record could not be written.</summary>
+    public class PharmacyDataDbException : Exception
+    {
+        public PharmacyDataDbException(string message) : base(message) { }
+        public PharmacyDataDbException(string message, Exception inner) : base(message, inner) { }
     }
 
     /// <summary>Pharmacy look-ups (pharmacy_mstr).</summary>
@@ -226,6 +296,188 @@ namespace GalraNo.EMR.Data.Medication
             return "pharmacy_id, name, address_line_1, address_line_2, city, state, zip, phone, fax, ncpdp_id, npi, pharmacy_model ";
         }
 
+        private const string C_ERX_COLUMNS = "ncpdp_id, name, address_line_1, address_line_2, city, state, zip, phone, fax, npi, pharmacy_model, "
+            + "enroll_date, unenroll_date, partner_account, service_level, store_number, network, specialty_ind, longtermcare_ind ";
+
+        /// <summary>The practice's pharmacies mapped to an e-prescribing pharmacy (pharmacy_mstr.ncpdp_id set).</summary>
+        public List<PharmacyData> GetMappedPharmacyMasterEntries()
+        {
+            return LoadMaster("COALESCE(ncpdp_id, '') <> ''");
+        }
+
+        /// <summary>The practice's pharmacies mapped to none.</summary>
+        public List<PharmacyData> GetUnmappedPharmacyMasterEntries()
+        {
+            return LoadMaster("COALESCE(ncpdp_id, '') = ''");
+        }
+
+        /// <summary>The e-prescribing pharmacies downloaded (erx_pharmacy).</summary>
+        public List<PharmacyData> GetAllErxPharmacyData()
+        {
+            return LoadErx(null);
+        }
+
+        public List<PharmacyData> GetMappedErxPharmacyData()
+        {
+            return LoadErx("ncpdp_id IN (SELECT ncpdp_id FROM pharmacy_mstr WHERE ncpdp_id IS NOT NULL)");
+        }
+
+        public List<PharmacyData> GetUnmappedErxPharmacyData()
+        {
+            return LoadErx("ncpdp_id NOT IN (SELECT ncpdp_id FROM pharmacy_mstr WHERE ncpdp_id IS NOT NULL)");
+        }
+
+        /// <summary>The practice's pharmacy the e-prescribing pharmacy is mapped to, or null.</summary>
+        public PharmacyData GetMappedSystemPharmacyFromErxPharmacy(PharmacyData erxPharmacy)
+        {
+            if (erxPharmacy == null || string.IsNullOrEmpty(erxPharmacy.NCPDPID))
+                return null;
+            List<PharmacyData> found = LoadMaster("ncpdp_id = @ncpdp_id", new SmartParam("@ncpdp_id", erxPharmacy.NCPDPID));
+            return found.Count > 0 ? found[0] : null;
+        }
+
+        /// <summary>The e-prescribing pharmacy the practice's pharmacy is mapped to, or null.</summary>
+        public PharmacyData GetMappedErxPharmacyFromSystemPharmacy(PharmacyData systemPharmacy)
+        {
+            if (systemPharmacy == null || string.IsNullOrEmpty(systemPharmacy.NCPDPID))
+                return null;
+            List<PharmacyData> found = LoadErx("ncpdp_id = @ncpdp_id", new SmartParam("@ncpdp_id", systemPharmacy.NCPDPID));
+            return found.Count > 0 ? found[0] : null;
+        }
+
+        /// <summary>Adds the e-prescribing pharmacy, or updates the one of its NCPDP id.</summary>
+        public bool UpsertErxPharmacyRecord(PharmacyData p, int userId)
+        {
+            if (string.IsNullOrEmpty(p.NCPDPID))
+                throw new PharmacyDataDbException("The pharmacy has no NCPDP id.");
+            SmartParam[] values = {
+                new SmartParam("@ncpdp_id", p.NCPDPID), new SmartParam("@name", p.PharmacyName ?? string.Empty),
+                new SmartParam("@address_line_1", p.AddressLine1 ?? string.Empty), new SmartParam("@address_line_2", p.AddressLine2 ?? string.Empty),
+                new SmartParam("@city", p.City ?? string.Empty), new SmartParam("@state", p.State ?? string.Empty), new SmartParam("@zip", p.Zip ?? string.Empty),
+                new SmartParam("@phone", p.Phone ?? string.Empty), new SmartParam("@fax", p.Fax ?? string.Empty), new SmartParam("@npi", p.NPI ?? string.Empty),
+                new SmartParam("@pharmacy_model", p.PharmacyModel ?? string.Empty), new SmartParam("@enroll_date", p.EnrollDate),
+                new SmartParam("@unenroll_date", p.UnEnrollDate), new SmartParam("@partner_account", p.PartnerAccount ?? string.Empty),
+                new SmartParam("@service_level", p.ServiceLevel ?? string.Empty), new SmartParam("@store_number", p.StoreNumber ?? string.Empty),
+                new SmartParam("@network", p.PharmacyNetwork ?? string.Empty), new SmartParam("@specialty_ind", p.SpecialtyIndicator ?? string.Empty),
+                new SmartParam("@longtermcare_ind", p.LongTermCareIndicator ?? string.Empty), new SmartParam("@user_id", userId) };
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                if (client.ExecuteNonQuery("UPDATE erx_pharmacy SET name = @name, address_line_1 = @address_line_1, address_line_2 = @address_line_2, "
+                    + "city = @city, state = @state, zip = @zip, phone = @phone, fax = @fax, npi = @npi, pharmacy_model = @pharmacy_model, "
+                    + "enroll_date = @enroll_date, unenroll_date = @unenroll_date, partner_account = @partner_account, service_level = @service_level, "
+                    + "store_number = @store_number, network = @network, specialty_ind = @specialty_ind, longtermcare_ind = @longtermcare_ind, "
+                    + "modified_by = @user_id, modify_timestamp = CURRENT_TIMESTAMP WHERE ncpdp_id = @ncpdp_id", values) > 0)
+                    return true;
+                return client.ExecuteNonQuery("INSERT INTO erx_pharmacy (" + C_ERX_COLUMNS + ", created_by, create_timestamp, modified_by, modify_timestamp) "
+                    + "VALUES (@ncpdp_id, @name, @address_line_1, @address_line_2, @city, @state, @zip, @phone, @fax, @npi, @pharmacy_model, @enroll_date, "
+                    + "@unenroll_date, @partner_account, @service_level, @store_number, @network, @specialty_ind, @longtermcare_ind, @user_id, "
+                    + "CURRENT_TIMESTAMP, @user_id, CURRENT_TIMESTAMP)", values) > 0;
+            }
+        }
+
+        /// <summary>Adds the e-prescribing pharmacy to the practice's pharmacies, mapped to it; returns its new id.</summary>
+        public Guid AddNewPharmacyToSystem(PharmacyData p, int userId)
+        {
+            Guid id = Guid.NewGuid();
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                client.ExecuteNonQuery("INSERT INTO pharmacy_mstr (" + GetPharmacyMstrColumnsForSELECT() + ", delete_ind) VALUES (@pharmacy_id, @name, "
+                    + "@address_line_1, @address_line_2, @city, @state, @zip, @phone, @fax, @ncpdp_id, @npi, @pharmacy_model, 'N')",
+                    new SmartParam("@pharmacy_id", id.ToString().ToUpper()), new SmartParam("@name", p.PharmacyName ?? string.Empty),
+                    new SmartParam("@address_line_1", p.AddressLine1 ?? string.Empty), new SmartParam("@address_line_2", p.AddressLine2 ?? string.Empty),
+                    new SmartParam("@city", p.City ?? string.Empty), new SmartParam("@state", p.State ?? string.Empty), new SmartParam("@zip", p.Zip ?? string.Empty),
+                    new SmartParam("@phone", p.Phone ?? string.Empty), new SmartParam("@fax", p.Fax ?? string.Empty), new SmartParam("@ncpdp_id", p.NCPDPID ?? string.Empty),
+                    new SmartParam("@npi", p.NPI ?? string.Empty), new SmartParam("@pharmacy_model", p.PharmacyModel ?? string.Empty));
+            }
+            return id;
+        }
+
+        /// <summary>Maps the practice's pharmacy to the e-prescribing pharmacy.</summary>
+        public bool AddPharmacyMap(PharmacyData erxPharmacy, Guid pharmacyId, int userId)
+        {
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                return client.ExecuteNonQuery("UPDATE pharmacy_mstr SET ncpdp_id = @ncpdp_id WHERE pharmacy_id = @pharmacy_id",
+                    new SmartParam("@ncpdp_id", erxPharmacy.NCPDPID ?? string.Empty), new SmartParam("@pharmacy_id", pharmacyId.ToString().ToUpper())) > 0;
+            }
+        }
+
+        /// <summary>Unmaps the practice's pharmacy mapped to that NCPDP id.</summary>
+        public bool RemovePharmacyMap(string ncpdpId)
+        {
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                return client.ExecuteNonQuery("UPDATE pharmacy_mstr SET ncpdp_id = NULL WHERE ncpdp_id = @ncpdp_id",
+                    new SmartParam("@ncpdp_id", ncpdpId ?? string.Empty)) > 0;
+            }
+        }
+
+        /// <summary>Shows the hidden pharmacy again.</summary>
+        public bool UnhidePharmacy(PharmacyData systemPharmacy, int userId)
+        {
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                return client.ExecuteNonQuery("UPDATE pharmacy_mstr SET delete_ind = 'N' WHERE pharmacy_id = @pharmacy_id",
+                    new SmartParam("@pharmacy_id", systemPharmacy.PharmacyID ?? string.Empty)) > 0;
+            }
+        }
+
+        /// <summary>Shows again the hidden unmapped pharmacy that matches the e-prescribing pharmacy and maps it to it.</summary>
+        public bool UnhideAndMapPharmacy(PharmacyData erxPharmacy, int userId)
+        {
+            foreach (PharmacyData hidden in LoadMaster("COALESCE(ncpdp_id, '') = '' AND delete_ind = 'Y'"))
+            {
+                if (!PharmacyData.MatchPharmacies(hidden, erxPharmacy))
+                    continue;
+                UnhidePharmacy(hidden, userId);
+                return AddPharmacyMap(erxPharmacy, new Guid(hidden.PharmacyID), userId);
+            }
+            return false;
+        }
+
+        private static List<PharmacyData> LoadMaster(string where, params SmartParam[] parameters)
+        {
+            List<PharmacyData> pharmacies = new List<PharmacyData>();
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            using (SmartDataTable table = new SmartDataTable("SELECT " + GetPharmacyMstrColumnsForSELECT() + ", delete_ind FROM pharmacy_mstr WHERE " + where
+                + " ORDER BY name", client, parameters))
+            {
+                foreach (SmartRow r in table)
+                {
+                    PharmacyData p = FromRow(r);
+                    p.DeleteInd = r["delete_ind"].IsNull ? "N" : r["delete_ind"].GetString();
+                    pharmacies.Add(p);
+                }
+            }
+            return pharmacies;
+        }
+
+        private static List<PharmacyData> LoadErx(string where, params SmartParam[] parameters)
+        {
+            List<PharmacyData> pharmacies = new List<PharmacyData>();
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            using (SmartDataTable table = new SmartDataTable("SELECT " + C_ERX_COLUMNS + "FROM erx_pharmacy" + (where == null ? string.Empty : " WHERE " + where)
+                + " ORDER BY name", client, parameters))
+            {
+                foreach (SmartRow r in table)
+                {
+                    pharmacies.Add(new PharmacyData
+                    {
+                        NCPDPID = r["ncpdp_id"].GetString(), PharmacyName = r["name"].GetString(),
+                        AddressLine1 = r["address_line_1"].GetString(), AddressLine2 = r["address_line_2"].GetString(),
+                        City = r["city"].GetString(), State = r["state"].GetString(), Zip = r["zip"].GetString(),
+                        Phone = r["phone"].GetString(), Fax = r["fax"].GetString(), NPI = r["npi"].GetString(),
+                        PharmacyModel = r["pharmacy_model"].GetString(), EnrollDate = r["enroll_date"].GetDateTimeSafe(),
+                        UnEnrollDate = r["unenroll_date"].GetDateTimeSafe(), PartnerAccount = r["partner_account"].GetString(),
+                        ServiceLevel = r["service_level"].GetString(), StoreNumber = r["store_number"].GetString(),
+                        PharmacyNetwork = r["network"].GetString(), SpecialtyIndicator = r["specialty_ind"].GetString(),
+                        LongTermCareIndicator = r["longtermcare_ind"].GetString()
+                    });
+                }
+            }
+            return pharmacies;
+        }
+
         public PharmacyData GetPharmacyMasterEntry(string pharmacyId)
         {
             Guid id;
@@ -237,6 +489,49 @@ namespace GalraNo.EMR.Data.Medication
         public PharmacyData GetErxPharmacyDataByNCPDP(string ncpdpId)
         {
             return Load("ncpdp_id = @key", new SmartParam("@key", ncpdpId ?? string.Empty));
+        }
+
+        /// <summary>The practice's pharmacies (pharmacy_mstr) whose fields start with the criteria given, by name.</summary>
+        public List<PharmacyData> GetFilteredPharmacyMasterEntries(GalraNo.EMR.Data.Common.DestinationPharmacySearchParams searchParams)
+        {
+            List<string> where = new List<string>();
+            List<SmartParam> parameters = new List<SmartParam>();
+            AddFilter(where, parameters, "name", searchParams.PharmacyName);
+            AddFilter(where, parameters, "ncpdp_id", searchParams.NCPDP);
+            AddFilter(where, parameters, "phone", searchParams.PhoneNumber);
+            AddFilter(where, parameters, "city", searchParams.City);
+            AddFilter(where, parameters, "state", searchParams.State);
+            AddFilter(where, parameters, "zip", searchParams.Zip);
+            string sql = "SELECT " + GetPharmacyMstrColumnsForSELECT() + "FROM pharmacy_mstr"
+                + (where.Count > 0 ? " WHERE " + string.Join(" AND ", where.ToArray()) : string.Empty) + " ORDER BY name";
+            List<PharmacyData> pharmacies = new List<PharmacyData>();
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            using (SmartDataTable table = new SmartDataTable(sql, client, parameters.ToArray()))
+            {
+                foreach (SmartRow r in table)
+                    pharmacies.Add(FromRow(r));
+            }
+            return pharmacies;
+        }
+
+        private static void AddFilter(List<string> where, List<SmartParam> parameters, string column, string value)
+        {
+            if (string.IsNullOrEmpty(value))
+                return;
+            where.Add(column + " LIKE @" + column);
+            parameters.Add(new SmartParam("@" + column, value.Trim() + "%"));
+        }
+
+        private static PharmacyData FromRow(SmartRow r)
+        {
+            return new PharmacyData
+            {
+                PharmacyID = r["pharmacy_id"].GetString(), PharmacyName = r["name"].GetString(),
+                AddressLine1 = r["address_line_1"].GetString(), AddressLine2 = r["address_line_2"].GetString(),
+                City = r["city"].GetString(), State = r["state"].GetString(), Zip = r["zip"].GetString(),
+                Phone = r["phone"].GetString(), Fax = r["fax"].GetString(), NCPDPID = r["ncpdp_id"].GetString(),
+                NPI = r["npi"].GetString(), PharmacyModel = r["pharmacy_model"].GetString()
+            };
         }
 
         private static PharmacyData Load(string where, SmartParam key)
@@ -259,8 +554,13 @@ namespace GalraNo.EMR.Data.Medication
         }
     }
 
+    public interface IErxDbHelper
+    {
+        PatientPharmacyIDs GetPatientPharmacy(string personId, string practiceId);
+    }
+
     /// <summary>E-prescribing look-ups: the pharmacies a prescription goes to.</summary>
-    public class ErxDbHelper
+    public class ErxDbHelper : IErxDbHelper
     {
         /// <summary>The patient's own pharmacies (patient_pharmacy, by preference order).</summary>
         public PatientPharmacyIDs GetPatientPharmacy(string personId, string practiceId)

@@ -75,7 +75,9 @@ namespace GalraNo.Erx.Data
     {
         public List<Identification> PrescriberIDs = new List<Identification>();
         public Name Name = new Name();
+        public string ClinicName = string.Empty;
         public Address Address = new Address();
+        public List<ContactNumber> ContactNumbers = new List<ContactNumber>();
     }
 
     public class Pharmacy
@@ -83,6 +85,7 @@ namespace GalraNo.Erx.Data
         public List<Identification> PharmacyIDs = new List<Identification>();
         public string StoreName = string.Empty;
         public Address Address = new Address();
+        public List<ContactNumber> ContactNumbers = new List<ContactNumber>();
     }
 
     public class DrugCoded
@@ -119,6 +122,12 @@ namespace GalraNo.Erx.Data
         public bool SubstitutionAllowed;
         public DateTime WrittenDate = Utility.DefaultDate();
         public DateTime LastFillDate = Utility.DefaultDate();
+    }
+
+    /// <summary>The medication a pharmacy dispensed, as a refill request names it.</summary>
+    public class DispensedMedication : Medication
+    {
+        public string MedName = string.Empty;
     }
 
     /// <summary>The answer carried by a refill response or a fill request.</summary>

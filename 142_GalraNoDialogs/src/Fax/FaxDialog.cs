@@ -12,11 +12,8 @@ using GalraNo.Core;
 using GalraNo.Core.Configuration;
 using GalraNo.Data;
 using GalraNo.BusinessEntity;
-using GalraNo.BusinessEntity.EMR;
-using GalraNo.ErxDownloads;
 using GalraNo.Dialogs.PharmacyDownload.View;
 using GalraNo.Core.Utilities;
-using GalraNo.Dialogs.FaxDocuments.View;
 
 namespace GalraNo.Dialogs.Fax
 {

@@ -13,9 +13,7 @@ namespace GalraNo.Dialogs.Fax
     using GalraNo.Data;
     using GalraNo.Erx;
     using Infragistics.Win.UltraWinTree;
-    using GalraNo.BusinessEntity.Patient.ER;
     using Infragistics.Win;
-    using Infragistics.Win.UltraWinGrid;
     using GalraNo.Controls;
 
     internal class StatusDialog : Form

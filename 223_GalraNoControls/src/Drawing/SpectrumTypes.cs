@@ -14,6 +14,8 @@ namespace GalraNo.Controls.Drawing
         Custom,
         /// <summary>The name other callers give Centered.</summary>
         Center = Centered,
+        /// <summary>The name the provider search dialog (142) gives Centered.</summary>
+        InnerCenter = Centered,
         /// <summary>A plain blend from corner to corner (the direction is the gradient mode's): Linear's.</summary>
         Corner_BL_To_TR = Linear
     }

@@ -50,5 +50,15 @@ namespace GalraNo.Controls.Grids
             get;
             set;
         }
+
+        /// <summary>
+        /// Whether the heading names the grouped column before the value ("Level: ERR") or shows the
+        /// value alone.
+        /// </summary>
+        bool UseColumnHeaderInGroup
+        {
+            get;
+            set;
+        }
     }
 }

@@ -35,7 +35,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls {
         }
 
         public override object Clone() {
-            return new OutlookGridAlphabeticGroup() { column = this.column, val = this.val, collapsed = this.collapsed, text = this.text, height = this.height };
+            return new OutlookGridAlphabeticGroup() { column = this.column, val = this.val, collapsed = this.collapsed, text = this.text, height = this.height, useColumnHeaderInGroup = this.useColumnHeaderInGroup };
         }
 
         public override int CompareTo(object obj) {

@@ -14,6 +14,7 @@ namespace GalraNo.Controls.Grids
         protected DataGridViewColumn column;
         protected int itemCount;
         protected int height;
+        protected bool useColumnHeaderInGroup = true;
 
         public OutlookgGridDefaultGroup()
         {
@@ -31,6 +32,8 @@ namespace GalraNo.Controls.Grids
             {
                 if (column == null)
                     return string.Format("Unbound group: {0} ({1})", Value, itemCount == 1 ? "1 item" : itemCount.ToString() + " items");
+                if (!useColumnHeaderInGroup)
+                    return string.Format("{0} ({1})", Value, itemCount == 1 ? "1 item" : itemCount.ToString() + " items");
                 return string.Format("{0}: {1} ({2})", column.HeaderText, Value, itemCount == 1 ? "1 item" : itemCount.ToString() + " items");
             }
             set { text = value; }
@@ -66,9 +69,15 @@ namespace GalraNo.Controls.Grids
             set { height = value; }
         }
 
+        public virtual bool UseColumnHeaderInGroup
+        {
+            get { return useColumnHeaderInGroup; }
+            set { useColumnHeaderInGroup = value; }
+        }
+
         public virtual object Clone()
         {
-            return new OutlookgGridDefaultGroup { column = this.column, val = this.val, collapsed = this.collapsed, text = this.text, height = this.height };
+            return new OutlookgGridDefaultGroup { column = this.column, val = this.val, collapsed = this.collapsed, text = this.text, height = this.height, useColumnHeaderInGroup = this.useColumnHeaderInGroup };
         }
 
         /// <summary>

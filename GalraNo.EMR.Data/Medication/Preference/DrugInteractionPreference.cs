@@ -38,6 +38,21 @@ namespace GalraNo.EMR.Data.Medication.Preference
     /// <summary>Reads the DUR settings from the user's preference items (user_pref, names "dur_*").</summary>
     public class PreferenceLoader
     {
+        /// <summary>Whether a quantity may be text ("1": yes).</summary>
+        public static bool GetAllowNonNumericQuantityPreference()
+        {
+            return new Preferences("-1").Value(Preferences.Pref.ePrescribing.allow_non_numeric_qty) == "1";
+        }
+
+        /// <summary>The most rows a search shows (preference 121 of all users; 0 or less: no limit).</summary>
+        public static int GetMaxRowsPreference()
+        {
+            int maxRows;
+            if (!int.TryParse(new Preferences("-1").Value(121), out maxRows))
+                maxRows = 0;
+            return maxRows;
+        }
+
         public DrugInteractionPreference GetByUserID(int userId, string enterpriseId, string practiceId)
         {
             string uid = userId.ToString();

@@ -16,6 +16,12 @@ namespace Infragistics.Win.UltraWinScrollBar
     {
         public ScrollBarViewStyle ViewStyle { get; set; }
     }
+
+    /// <summary>A scroll bar's element (its context is its orientation).</summary>
+    public class ScrollBarUIElement : UIElement
+    {
+        public ScrollBarUIElement(UIElement parent, System.Windows.Forms.Orientation orientation) : base(parent) { PrimaryContext = orientation; }
+    }
 }
 
 namespace Infragistics.Win.UltraWinListView

@@ -54,5 +54,10 @@ namespace GalraNo.Dialogs.PharmacyDownload.Data
         /// been used in matching.
         /// </summary>
         MatchesAnotherDownloadedPharm,
+
+        // The names the indicator is set under when matches are sorted out (DownloadPharmacy.SetIndicator).
+        MatchesMultiplePharmacies = MultipleMatchingPharmacies,
+
+        PossibleDuplicate = CanBeMapped,
     }
 }

@@ -4,7 +4,7 @@ using GalraNo.Erx.Data;
 
 namespace GalraNo.Erx.SureScripts
 {
-	public static class Misc
+	public static partial class Misc
 	{
         public static string MedicationInfo(DispensedMedication MedItem)
         {
