@@ -893,7 +893,9 @@ Public Class SydeNia
     Public Sub ReportFilterFields(ByVal acFilterFields() As MITAREXRptFilterFields)
         macFilterFields = Support.CopyArray(acFilterFields)
     End Sub
-    Public Sub SetReportHeader(ByVal iSection As Short, ByVal sValue As String, ByVal yAlign As Byte, Optional ByVal sFilter As String = Nothing)
+    ' The listings (129) that give no alignment take the one the others pass: 1 (centred) for a header
+    ' line, 0 for a footer line.
+    Public Sub SetReportHeader(ByVal iSection As Short, ByVal sValue As String, Optional ByVal yAlign As Byte = 1, Optional ByVal sFilter As String = Nothing)
         Dim iFirst As Short
         ' The field is Nothing only if Header was set to Nothing. In that case the first row goes
         ' to column 1 rather than 0.
@@ -910,7 +912,7 @@ Public Class SydeNia
         macHeader(3, iFirst) = yAlign
         macHeader(4, iFirst) = sFilter
     End Sub
-    Public Sub SetReportFooter(ByVal iSection As Short, ByVal sValue As String, ByVal yAlign As Byte)
+    Public Sub SetReportFooter(ByVal iSection As Short, ByVal sValue As String, Optional ByVal yAlign As Byte = 0)
         Dim iFirst As Short
 
         If macFooter Is Nothing Then
@@ -966,6 +968,8 @@ Public Class SydeNia
         ngReportDesignerShowReport = 0
         ngReportDesignerShowMemorized = 1
         ngReportDesignerSystemReport = 2
+        ' Another version's name (129): a memorized report run by its report ID and type, as a system report.
+        ReportRunPlaybook = ngReportDesignerSystemReport
         ngReportDesignerShowReportEMR = 3
         ngReportDesignerShowMemorizedEMR = 4
         ngReportDesignerBinaryReportEMR = 5

@@ -9,7 +9,7 @@ Imports GalraNo.Epm.MainApplication.Common
 ''' Shared members are never exposed to COM, so MMLicense, MMMisc, MMODBC, MMPlaybook, MMSecurity,
 ''' MMEventsSettings and MainForm can be used only from .NET code in the same process.
 ''' </summary>
-<ComClass(ClassId, InterfaceId, EventsId), Runtime.InteropServices.ComDefaultInterface(GetType(INGEPMCShared))> _
+<ComClass(MITAREXShared.ClassId, MITAREXShared.InterfaceId, MITAREXShared.EventsId), Runtime.InteropServices.ComDefaultInterface(GetType(INGEPMCShared))> _
 Public Class MITAREXShared
     Implements INGEPMCShared
 

@@ -19,7 +19,7 @@ Partial Public Module modReportListings
     Dim tmpReports As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
     Dim tmpReportTempTable() As BelraVo = Nothing
     Dim tmpReportColumns() As MITAREXReportColumns = Nothing
-    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim tmpReportTrans As MITAREXTransType = New MITAREXTransType()
     Dim tmpReportProperties As MITAREXRptProperties = New MITAREXRptProperties()
 
@@ -93,7 +93,7 @@ Partial Public Module modReportListings
     Dim tmpReportColumns() As MITAREXReportColumns = Nothing
     Dim tmpReportFilterFields() As MITAREXRptFilterFields = Nothing
     Dim tmpReportSQLType() As Byte = Nothing
-    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim tmpReportTrans As MITAREXTransType = New MITAREXTransType()
     Dim tmpReportProperties As MITAREXRptProperties = New MITAREXRptProperties()
 
@@ -165,7 +165,7 @@ Partial Public Module modReportListings
     Dim tmpReportColumns() As MITAREXReportColumns = Nothing
     Dim tmpReportFilterFields() As MITAREXRptFilterFields = Nothing
     Dim tmpReportSQLType() As Byte = Nothing
-    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim tmpReportTrans As MITAREXTransType = New MITAREXTransType()
     Dim tmpReportProperties As MITAREXRptProperties = New MITAREXRptProperties()
 
@@ -316,7 +316,7 @@ Partial Public Module modReportListings
     Dim tmpReportColumns() As MITAREXReportColumns = Nothing
     Dim tmpReportFilterFields() As MITAREXRptFilterFields = Nothing
     Dim tmpReportSQLType() As Byte = Nothing
-    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim tmpReportTrans As MITAREXTransType = New MITAREXTransType()
     Dim tmpReportProperties As MITAREXRptProperties = New MITAREXRptProperties()
 
@@ -390,7 +390,7 @@ Partial Public Module modReportListings
     Dim tmpReportColumns() As MITAREXReportColumns = Nothing
     Dim tmpReportFilterFields() As MITAREXRptFilterFields = Nothing
     Dim tmpReportSQLType() As Byte = Nothing
-    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim tmpReportTrans As MITAREXTransType = New MITAREXTransType()
     Dim tmpReportProperties As MITAREXRptProperties = New MITAREXRptProperties()
 
@@ -467,7 +467,7 @@ Partial Public Module modReportListings
     Dim tmpReportColumns() As MITAREXReportColumns = Nothing
     Dim tmpReportFilterFields() As MITAREXRptFilterFields = Nothing
     Dim tmpReportSQLType() As Byte = Nothing
-    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim tmpript As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim tmpReportTrans As MITAREXTransType = New MITAREXTransType()
     Dim tmpReportProperties As MITAREXRptProperties = New MITAREXRptProperties()
 

@@ -24,7 +24,7 @@ Partial Public Module modReportListings
         Dim strTempTables() As BelraVo = Nothing
         Dim ReportColumns() As MITAREXReportColumns = Nothing
         Dim ReportFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim objTransType As New MITAREXTransType
         Dim EMRRptProperties As New MITAREXRptProperties
         Dim ReportFilterSQLType() As Byte = Nothing
@@ -130,7 +130,7 @@ Partial Public Module modReportListings
         Dim strTempTables() As BelraVo = Nothing
         Dim ReportColumns() As MITAREXReportColumns = Nothing
         Dim ReportFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim objTransType As New MITAREXTransType
         Dim EMRRptProperties As New MITAREXRptProperties
         Dim ReportFilterSQLType() As Byte = Nothing
@@ -221,7 +221,7 @@ Partial Public Module modReportListings
         Dim strTempTables() As BelraVo = Nothing
         Dim ReportColumns() As MITAREXReportColumns = Nothing
         Dim ReportFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim objTransType As New MITAREXTransType
         Dim EMRRptProperties As New MITAREXRptProperties
         Dim ReportFilterSQLType() As Byte = Nothing
@@ -311,7 +311,7 @@ Partial Public Module modReportListings
         Dim strTempTables() As BelraVo = Nothing
         Dim ReportColumns() As MITAREXReportColumns = Nothing
         Dim ReportFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim objTransType As New MITAREXTransType
         Dim EMRRptProperties As New MITAREXRptProperties
         Dim ReportFilterSQLType() As Byte = Nothing
@@ -405,7 +405,7 @@ Partial Public Module modReportListings
         Dim strTempTables() As BelraVo = Nothing
         Dim ReportColumns() As MITAREXReportColumns = Nothing
         Dim ReportFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim objTransType As New MITAREXTransType
         Dim EMRRptProperties As New MITAREXRptProperties
         Dim ReportFilterSQLType() As Byte = Nothing
@@ -494,7 +494,7 @@ Partial Public Module modReportListings
         Dim strTempTables() As BelraVo = Nothing
         Dim ReportColumns() As MITAREXReportColumns = Nothing
         Dim ReportFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim objTransType As New MITAREXTransType
         Dim EMRRptProperties As New MITAREXRptProperties
         Dim ReportFilterSQLType() As Byte = Nothing

@@ -53,14 +53,14 @@ Partial Public Module modReportListings
         Dim sRptTempTables() As BelraVo = Nothing
         Dim sRptColumns() As MITAREXReportColumns = Nothing
         Dim sRptFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTransType As New MITAREXTransType
         Dim cReportProperties As New MITAREXRptProperties
         Dim sSQLFilterTypes() As Byte = Nothing
 
         ' This check comes first. When it returns True, the report server runs the report, so
         ' nothing below is built and MMStartReport is never called.
-        If (MMUseReportServer(ReportType:=RPT_MM, ReportName:="Authorizations")) Then
+        If (MMUseReportServer(RPT_MM, "Authorizations")) Then
             'They have selected the Visual Reporting System, so start the Visual report
             Exit Sub
         End If
@@ -156,14 +156,14 @@ Partial Public Module modReportListings
         Dim sRptTempTables() As BelraVo = Nothing
         Dim sRptColumns() As MITAREXReportColumns = Nothing
         Dim sRptFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTransType As New MITAREXTransType
         Dim cReportProperties As New MITAREXRptProperties
         Dim sSQLFilterTypes() As Byte = Nothing
 
         ' This follows the same flow as the authorization report. Only the engine procedure, the
         ' drill type and the names differ.
-        If (MMUseReportServer(ReportType:=RPT_MM, ReportName:="Referrals")) Then
+        If (MMUseReportServer(RPT_MM, "Referrals")) Then
             'They have selected the Visual Reporting System, so start the Visual report
             Exit Sub
         End If
@@ -243,14 +243,14 @@ Partial Public Module modReportListings
         Dim sRptTempTables() As BelraVo = Nothing
         Dim sRptColumns() As MITAREXReportColumns = Nothing
         Dim sRptFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTransType As New MITAREXTransType
         Dim cReportProperties As New MITAREXRptProperties
         Dim sSQLFilterTypes() As Byte = Nothing
 
         ' This report pairs RPT_FM with eRptType.ertFileMaintenance below. The authorization and
         ' referral reports pair RPT_MM with ertMMPracMgmt.
-        If (MMUseReportServer(ReportType:=RPT_FM, ReportName:="Contract Maintenance Listing")) Then
+        If (MMUseReportServer(RPT_FM, "Contract Maintenance Listing")) Then
             'They have selected the Visual Reporting System, so start the Visual report
             Exit Sub
         End If
@@ -334,14 +334,14 @@ Partial Public Module modReportListings
         Dim sRptTempTables() As BelraVo = Nothing
         Dim sRptColumns() As MITAREXReportColumns = Nothing
         Dim sRptFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTransType As New MITAREXTransType
         Dim cReportProperties As New MITAREXRptProperties
         Dim sSQLFilterTypes() As Byte = Nothing
 
         ' RPT_FM is used here, matching ertFileMaintenance below, although the engine is the claim
         ' report engine.
-        If (MMUseReportServer(ReportType:=RPT_FM, ReportName:="Submitter Profiles Listing")) Then
+        If (MMUseReportServer(RPT_FM, "Submitter Profiles Listing")) Then
             'They have selected the Visual Reporting System, so start the Visual report
             Exit Sub
         End If
@@ -420,12 +420,12 @@ Partial Public Module modReportListings
         Dim sRptTempTables() As BelraVo = Nothing
         Dim sRptColumns() As MITAREXReportColumns = Nothing
         Dim sRptFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTransType As New MITAREXTransType
         Dim cReportProperties As New MITAREXRptProperties
         Dim sSQLFilterTypes() As Byte = Nothing
 
-        If (MMUseReportServer(ReportType:=RPT_FM, ReportName:="Claim Edits Listing")) Then
+        If (MMUseReportServer(RPT_FM, "Claim Edits Listing")) Then
             'They have selected the Visual Reporting System, so start the Visual report
             Exit Sub
         End If
@@ -505,12 +505,12 @@ Partial Public Module modReportListings
         Dim sRptSQL() As MITAREXTransTSType = Nothing
         Dim sRptTempTables() As BelraVo = Nothing
         Dim sRptColumns() As MITAREXReportColumns = Nothing
-        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTransType As New MITAREXTransType
         Dim cReportProperties As New MITAREXRptProperties
         Dim sSQLFilterTypes() As Byte = Nothing
 
-        If (MMUseReportServer(ReportType:=RPT_FM, ReportName:="Dunning Message Master")) Then
+        If (MMUseReportServer(RPT_FM, "Dunning Message Master")) Then
             'They have selected the Visual Reporting System, so start the Visual report
             Exit Sub
         End If
@@ -600,7 +600,7 @@ Partial Public Module modReportListings
         Dim sRptSQL() As MITAREXTransTSType = Nothing
         Dim sRptTempTables() As BelraVo = Nothing
         Dim sRptColumns() As MITAREXReportColumns = Nothing
-        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTransType As New MITAREXTransType
         Dim cReportProperties As New MITAREXRptProperties
         Dim sSQLFilterTypes() As Byte = Nothing

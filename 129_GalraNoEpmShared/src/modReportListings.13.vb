@@ -39,7 +39,7 @@ Partial Public Module modReportListings
         TempTable = Nothing
         Columns = Nothing
         Filters = Nothing
-        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transx As New MITAREXTransType()
         rptProps = New MITAREXRptProperties()
         FilterSQLType = Nothing
@@ -135,7 +135,7 @@ Partial Public Module modReportListings
         sql = Nothing
         TempTable = Nothing
         Columns = Nothing
-        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transx As New MITAREXTransType()
         rptProps = New MITAREXRptProperties()
         Filters = Nothing
@@ -220,7 +220,7 @@ Partial Public Module modReportListings
         TempTable = Nothing
         Columns = Nothing
         Filters = Nothing
-        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transx As New MITAREXTransType()
         rptProps = New MITAREXRptProperties()
         FilterSQLType = Nothing
@@ -301,7 +301,7 @@ Partial Public Module modReportListings
         TempTable = Nothing
         Columns = Nothing
         Filters = Nothing
-        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transx As New MITAREXTransType()
         rptProps = New MITAREXRptProperties()
         FilterSQLType = Nothing
@@ -379,7 +379,7 @@ Partial Public Module modReportListings
         Columns = Nothing
         Filters = Nothing
 
-        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transx As New MITAREXTransType()
         rptProps = New MITAREXRptProperties()
         FilterSQLType = Nothing
@@ -454,7 +454,7 @@ Partial Public Module modReportListings
         TempTable = Nothing
         Columns = Nothing
 
-        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transx As New MITAREXTransType()
         rptProps = New MITAREXRptProperties()
         FilterSQLType = Nothing
@@ -529,7 +529,7 @@ Partial Public Module modReportListings
         Columns = Nothing
         Filters = Nothing
 
-        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        ReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transx As New MITAREXTransType()
         rptProps = New MITAREXRptProperties()
         FilterSQLType = Nothing

@@ -17,7 +17,7 @@ Partial Public Module modReportListings
         Dim aReportFilterFields() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
         Dim aReportTempTables() As Components.Reports.TempTables.BelraVo = Nothing
         Dim aReportFilterSQLType() As Byte = Nothing
-        Dim oReportDesigner As New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oTransType As New Components.Odbc.MITAREXTransType
 
@@ -97,7 +97,7 @@ Partial Public Module modReportListings
         Dim aReportFilterFields() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
         Dim aReportTempTables() As Components.Reports.TempTables.BelraVo = Nothing
         Dim aReportFilterSQLType() As Byte = Nothing
-        Dim oReportDesigner As New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oTransType As New Components.Odbc.MITAREXTransType
 
@@ -170,7 +170,7 @@ Partial Public Module modReportListings
         Dim aReportTempTables() As Components.Odbc.MITAREXTransTSType = Nothing
         Dim aReportFilterSQLType() As Byte = Nothing
         Dim oReportDesigner As New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-            gcSecurity, gcTransMisc, Nothing, Nothing)
+            gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oTransType As New Components.Odbc.MITAREXTransType
 
@@ -235,7 +235,7 @@ Partial Public Module modReportListings
         Dim aReportTempTables() As Components.Odbc.MITAREXTransTSType = Nothing
         Dim aReportFilterSQLType() As Byte = Nothing
         Dim oReportDesigner As New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-            gcSecurity, gcTransMisc, Nothing, Nothing)
+            gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oTransType As New Components.Odbc.MITAREXTransType
 
@@ -305,7 +305,7 @@ Partial Public Module modReportListings
         Dim aReportTransSQL() As Components.Odbc.MITAREXTransTSType = Nothing
         Dim aReportFilterSQLType() As Byte = Nothing
         Dim oReportDesigner As New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-            gcSecurity, gcTransMisc, Nothing, Nothing)
+            gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oTransType As New Components.Odbc.MITAREXTransType
 
@@ -382,7 +382,7 @@ Partial Public Module modReportListings
         Dim aReportTransSQL() As Components.Odbc.MITAREXTransTSType = Nothing
         Dim aReportFilterSQLType() As Byte = Nothing
         Dim oReportDesigner As New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-            gcSecurity, gcTransMisc, Nothing, Nothing)
+            gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oTransType As New Components.Odbc.MITAREXTransType
 
@@ -464,7 +464,7 @@ Partial Public Module modReportListings
         Dim aReportTransSQL() As Components.Odbc.MITAREXTransTSType = Nothing
         Dim aReportFilterSQLType() As Byte = Nothing
         Dim oReportDesigner As New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-                                           gcSecurity, gcTransMisc, Nothing, Nothing)
+                                           gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oTransType As New Components.Odbc.MITAREXTransType
 

@@ -195,7 +195,7 @@ Partial Public Module modReportListings
 
         ' When the report server handles this report, the sub exits before the start check and
         ' before the designer is built.
-        If MMUseReportServer(RPT_PRACTICE_LIST) Then Exit Sub
+        If MMUseReportServer(RPT_PRACTICE_LIST, "Practice Listing") Then Exit Sub
         If Not MMStartReport("Practice Listing") Then Exit Sub
         InitPass(oFileMaintRpts)
         With oFileMaintRpts
@@ -257,7 +257,7 @@ Partial Public Module modReportListings
 
         ' Report-server routing is checked first, so the start check runs only for reports built
         ' locally.
-        If MMUseReportServer(RPT_COLLECTIONLIST_DRILLDOWN) Then Exit Sub
+        If MMUseReportServer(RPT_COLLECTIONLIST_DRILLDOWN, "Collections FollowUp List") Then Exit Sub
         If Not MMStartReport("Collections FollowUp List") Then Exit Sub
 
         InitPass(oFinancialRpts)
@@ -329,7 +329,7 @@ Partial Public Module modReportListings
         ' components.
         Dim oSchedRpts As New MITAREXSchedRpts(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc)
         '---------------------------------------------------------------------
-        If MMUseReportServer(RPT_CLASSIFICATION_LIST) Then Exit Sub
+        If MMUseReportServer(RPT_CLASSIFICATION_LIST, "Classification Listing") Then Exit Sub
         If Not MMStartReport("Classification Listing") Then Exit Sub
 
         InitPass(oSchedRpts)
@@ -402,7 +402,7 @@ Partial Public Module modReportListings
         ' Moving either line changes whether MMStartReport has already run when the report server
         ' takes over.
         If Not MMStartReport(gsSigEvents) Then Exit Sub
-        If MMUseReportServer(RPT_SIGNIFICANT_EVENTS) Then Exit Sub
+        If MMUseReportServer(RPT_SIGNIFICANT_EVENTS, gsSigEvents) Then Exit Sub
 
         InitPass(oGeneralRpts)
         With oGeneralRpts
@@ -466,7 +466,7 @@ Partial Public Module modReportListings
 
         Dim oSchedRpts As New MITAREXSchedRpts(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc)
         '---------------------------------------------------------------------
-        If MMUseReportServer(RPT_EVENT_CHAIN_LIST) Then Exit Sub
+        If MMUseReportServer(RPT_EVENT_CHAIN_LIST, "Event Chain Listing") Then Exit Sub
         If Not MMStartReport("Event Chain Listing") Then Exit Sub
 
         InitPass(oSchedRpts)

@@ -34,7 +34,7 @@ Partial Public Module modReportListings
         Dim aTempTables() As BelraVo = Nothing
         Dim aColumns() As MITAREXReportColumns = Nothing
         Dim aFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transType As New MITAREXTransType
         Dim rptProperties As New MITAREXRptProperties
         Dim aFilterSQLType() As Byte = Nothing
@@ -138,7 +138,7 @@ Partial Public Module modReportListings
         Dim aTempTables() As BelraVo = Nothing
         Dim aColumns() As MITAREXReportColumns = Nothing
         Dim aFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transType As New MITAREXTransType
         Dim rptProperties As New MITAREXRptProperties
         Dim aFilterSQLType() As Byte = Nothing
@@ -214,7 +214,7 @@ Partial Public Module modReportListings
         Dim aTempTables() As BelraVo = Nothing
         Dim aColumns() As MITAREXReportColumns = Nothing
         Dim aFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transType As New MITAREXTransType
         Dim rptProperties As New MITAREXRptProperties
         Dim aFilterSQLType() As Byte = Nothing
@@ -284,7 +284,7 @@ Partial Public Module modReportListings
 
         Dim rptGeneric As New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim aColumns() As MITAREXReportColumns = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transType As New MITAREXTransType
         Dim rptProperties As New MITAREXRptProperties
         If MMUseReportServer(10, "Code Tables") Then
@@ -337,7 +337,7 @@ Partial Public Module modReportListings
     Public Sub MMRptMasterLists(ByRef sTitle As String, ByRef sMasterListName As String)
         Dim rptGeneric As New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim aColumns() As MITAREXReportColumns = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transType As New MITAREXTransType
         Dim rptProperties As New MITAREXRptProperties
 
@@ -392,7 +392,7 @@ Partial Public Module modReportListings
 
         Dim rptFileMaint As New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim aColumns() As MITAREXReportColumns = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transType As New MITAREXTransType
         Dim rptProperties As New MITAREXRptProperties
         ' Report number 10 here matches ReportType below.
@@ -450,7 +450,7 @@ Partial Public Module modReportListings
 
         Dim rptFileMaint As New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim aColumns() As MITAREXReportColumns = Nothing
-        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim transType As New MITAREXTransType
         Dim rptProperties As New MITAREXRptProperties
 

@@ -27,7 +27,7 @@ Partial Public Module modReportListings
 
         oSQLRpt = New GalraNo.Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         aRptCols = Nothing
-        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         oTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         oRptProps = New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -105,7 +105,7 @@ Partial Public Module modReportListings
 
         oSQLRpt = New GalraNo.Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         aRptCols = Nothing
-        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         oTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         oRptProps = New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -160,7 +160,7 @@ Partial Public Module modReportListings
 
         oSQLRpt = New GalraNo.Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         aRptCols = Nothing
-        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         oTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         oRptProps = New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -219,7 +219,7 @@ Partial Public Module modReportListings
 
         oSQLRpt = New GalraNo.Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         aRptCols = Nothing
-        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         oTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         oRptProps = New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -300,7 +300,7 @@ Partial Public Module modReportListings
 
         oSQLRpt = New GalraNo.Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         aRptCols = Nothing
-        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         oTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         oRptProps = New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -356,7 +356,7 @@ Partial Public Module modReportListings
 
         oSQLRpt = New GalraNo.Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         aRptCols = Nothing
-        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         oTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         oRptProps = New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -412,7 +412,7 @@ Partial Public Module modReportListings
 
         oSQLRpt = New GalraNo.Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         aRptCols = Nothing
-        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         oTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         oRptProps = New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -468,7 +468,7 @@ Partial Public Module modReportListings
 
         oSQLRpt = New GalraNo.Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         aRptCols = Nothing
-        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        oEPMRpt = New GalraNo.[Shared].ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         oTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         oRptProps = New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
 

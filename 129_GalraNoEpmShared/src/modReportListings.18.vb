@@ -32,7 +32,7 @@ Partial Public Module modReportListings
 
         Rpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Erase ReportColumns
-        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim GTrans As MITAREXTransType = New MITAREXTransType()
         RptProps = New MITAREXRptProperties
 
@@ -124,7 +124,7 @@ Partial Public Module modReportListings
 
         Rpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Erase ReportColumns
-        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim GTrans As MITAREXTransType = New MITAREXTransType
         RptProps = New MITAREXRptProperties
 
@@ -197,7 +197,7 @@ Partial Public Module modReportListings
         Erase ReportColumns
         Erase ReportFilterFields
 
-        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim GTrans As MITAREXTransType = New MITAREXTransType()
         RptProps = New MITAREXRptProperties
         Erase RptSpecs
@@ -282,7 +282,7 @@ Partial Public Module modReportListings
         Erase ReportColumns
         Erase ReportFilterFields
 
-        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim GTrans As MITAREXTransType = New MITAREXTransType()
         RptProps = New MITAREXRptProperties
         Erase RptSpecs
@@ -370,7 +370,7 @@ Partial Public Module modReportListings
         Erase ReportColumns
         Erase ReportFilterFields
 
-        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim GTrans As MITAREXTransType = New MITAREXTransType()
         RptProps = New MITAREXRptProperties
         Erase RptSpecs
@@ -457,7 +457,7 @@ Partial Public Module modReportListings
         Erase ReportColumns
         Erase ReportFilterFields
 
-        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim GTrans As MITAREXTransType = New MITAREXTransType()
         RptProps = New MITAREXRptProperties
         Erase RptSpecs
@@ -532,7 +532,7 @@ Partial Public Module modReportListings
 
         Rpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Erase ReportColumns
-        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Report = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim GTrans As MITAREXTransType = New MITAREXTransType
         RptProps = New MITAREXRptProperties
 

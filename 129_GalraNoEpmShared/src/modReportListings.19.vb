@@ -18,7 +18,7 @@ Partial Public Module modReportListings
     Public Sub MMRptDiagStatusMst()
         Dim mcEPM As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim vntReportColumns As MITAREXReportColumns() = Nothing
-        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim mcTransType As MITAREXTransType = New MITAREXTransType
         Dim mcReportProperties As MITAREXRptProperties = New MITAREXRptProperties
 
@@ -93,7 +93,7 @@ Exit_Renamed:
     Public Sub MMRptProblemClinicalStatusMst()
         Dim mcEPM As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim vntReportColumns As MITAREXReportColumns() = Nothing
-        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim mcTransType As MITAREXTransType = New MITAREXTransType
         Dim mcReportProperties As MITAREXRptProperties = New MITAREXRptProperties
 
@@ -148,7 +148,7 @@ Exit_Renamed:
     Public Sub MMRptLabResultSequenceMst()
         Dim mcEPM As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim vntReportColumns As MITAREXReportColumns() = Nothing
-        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim mcTransType As MITAREXTransType = New MITAREXTransType
         Dim mcReportProperties As MITAREXRptProperties = New MITAREXRptProperties
 
@@ -203,7 +203,7 @@ Exit_Renamed:
     Public Sub MMRptMedicationDefaultsMst(ByVal sEnterpriseId As String, ByVal sPracticeId As String, ByVal iUserId As Integer)
         Dim mcEPM As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim vntReportColumns As MITAREXReportColumns() = Nothing
-        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim mcTransType As MITAREXTransType = New MITAREXTransType
         Dim mcReportProperties As MITAREXRptProperties = New MITAREXRptProperties
         Dim vntTransSQL As MITAREXTransTSType() = Nothing
@@ -273,7 +273,7 @@ Exit_Renamed:
     Public Sub MMRptMedConceptDefaultsMst(ByVal sEnterpriseId As String, ByVal sPracticeId As String, ByVal iUserId As Integer)
         Dim mcEPM As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim vntReportColumns As MITAREXReportColumns() = Nothing
-        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim mcTransType As MITAREXTransType = New MITAREXTransType
         Dim mcReportProperties As MITAREXRptProperties = New MITAREXRptProperties
         Dim vntTransSQL As MITAREXTransTSType() = Nothing
@@ -340,7 +340,7 @@ Exit_Renamed:
     Public Sub MMRptEtcDefaultsMst(ByVal sEnterpriseId As String, ByVal sPracticeId As String, ByVal iUserId As Integer)
         Dim mcEPM As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim vntReportColumns As MITAREXReportColumns() = Nothing
-        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim mcTransType As MITAREXTransType = New MITAREXTransType
         Dim mcReportProperties As MITAREXRptProperties = New MITAREXRptProperties
         Dim vntTransSQL As MITAREXTransTSType() = Nothing
@@ -408,7 +408,7 @@ Exit_Renamed:
     Public Sub MMRptMedicationPracticeInterfaceMst()
         Dim mcEPM As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim vntReportColumns As MITAREXReportColumns() = Nothing
-        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim mcReportDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim mcTransType As MITAREXTransType = New MITAREXTransType
         Dim mcReportProperties As MITAREXRptProperties = New MITAREXRptProperties
         Dim vntTransSQL As MITAREXTransTSType() = Nothing

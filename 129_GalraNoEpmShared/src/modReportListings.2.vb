@@ -30,7 +30,7 @@ Partial Public Module modReportListings
 		Dim lRTDTempTable() As BelraVo = Nothing
 		Dim lRTDColumns() As MITAREXReportColumns = Nothing
 		Dim lRTDFilters() As MITAREXRptFilterFields = Nothing
-		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim lTRANSType As MITAREXTransType = New MITAREXTransType()
 		Dim lRTDProps As MITAREXRptProperties = New MITAREXRptProperties()
 		Dim lRTDFilterType() As Byte = Nothing
@@ -125,7 +125,7 @@ Partial Public Module modReportListings
 		Dim lRTDTempTable() As BelraVo = Nothing
 		Dim lRTDColumns() As MITAREXReportColumns = Nothing
 		Dim lRTDFilters() As MITAREXRptFilterFields = Nothing
-		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim lTRANSType As MITAREXTransType = New MITAREXTransType()
 		Dim lRTDProps As MITAREXRptProperties = New MITAREXRptProperties()
 		Dim lRTDFilterType() As Byte = Nothing
@@ -192,7 +192,7 @@ Partial Public Module modReportListings
 		Dim lRTDTempTable() As BelraVo = Nothing
 		Dim lRTDColumns() As MITAREXReportColumns = Nothing
 		Dim lRTDFilters() As MITAREXRptFilterFields = Nothing
-		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim lTRANSType As MITAREXTransType = New MITAREXTransType()
 		Dim lRTDProps As MITAREXRptProperties = New MITAREXRptProperties()
 		Dim lRTDFilterType() As Byte = Nothing
@@ -263,7 +263,7 @@ Partial Public Module modReportListings
 		Dim lRTDTempTable() As BelraVo = Nothing
 		Dim lRTDColumns() As MITAREXReportColumns = Nothing
 		Dim lRTDFilters() As MITAREXRptFilterFields = Nothing
-		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim lTRANSType As MITAREXTransType = New MITAREXTransType()
 		Dim lRTDProps As MITAREXRptProperties = New MITAREXRptProperties()
 		Dim lRTDFilterType() As Byte = Nothing
@@ -333,7 +333,7 @@ Partial Public Module modReportListings
 		Dim lRTDTempTable() As BelraVo = Nothing
 		Dim lRTDColumns() As MITAREXReportColumns = Nothing
 		Dim lRTDFilters() As MITAREXRptFilterFields = Nothing
-		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim lTRANSType As MITAREXTransType = New MITAREXTransType()
 		Dim lRTDProps As MITAREXRptProperties = New MITAREXRptProperties()
 		Dim lRTDFilterType() As Byte = Nothing
@@ -399,7 +399,7 @@ Partial Public Module modReportListings
 		Dim lRTDTempTable() As BelraVo = Nothing
 		Dim lRTDColumns() As MITAREXReportColumns = Nothing
 		Dim lRTDFilters() As MITAREXRptFilterFields = Nothing
-		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim lTRANSType As MITAREXTransType = New MITAREXTransType()
 		Dim lRTDProps As MITAREXRptProperties = New MITAREXRptProperties()
 		Dim lRTDFilterType() As Byte = Nothing
@@ -466,7 +466,7 @@ Partial Public Module modReportListings
 		Dim lRTDSQL() As MITAREXTransTSType = Nothing
 		Dim lRTDTempTable() As BelraVo = Nothing
 		Dim lRTDColumns() As MITAREXReportColumns = Nothing
-		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim r As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim lTRANSType As MITAREXTransType = New MITAREXTransType()
 		Dim lRTDProps As MITAREXRptProperties = New MITAREXRptProperties()
 		Dim lRTDFilterType() As Byte = Nothing

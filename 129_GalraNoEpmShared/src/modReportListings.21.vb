@@ -45,7 +45,7 @@ Partial Public Module modReportListings
 		Dim mcRptFlds As MITAREXReportColumns()
 		Dim mRptType As MITAREXTransTSType()
 		Dim moRptTT As BelraVo()
-		Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim moCTrans As MITAREXTransType = New MITAREXTransType
 		Dim moCRptPrp As MITAREXRptProperties = New MITAREXRptProperties
 		Dim mRptFSQLT() As Byte
@@ -135,7 +135,7 @@ Partial Public Module modReportListings
 		Dim mRptFSQLT() As Byte
 		Dim mRptType As MITAREXTransTSType()
 		Dim moRptTT As BelraVo()
-		Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim moCTrans As MITAREXTransType = New MITAREXTransType
 		Dim moCRptPrp As MITAREXRptProperties = New MITAREXRptProperties
 		
@@ -204,7 +204,7 @@ Partial Public Module modReportListings
 		Dim mcRptFlds As MITAREXReportColumns()
 		Dim mRptType As MITAREXTransTSType()
 		Dim moRptTT As BelraVo()
-		Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim moCTrans As MITAREXTransType = New MITAREXTransType
 		Dim moCRptPrp As MITAREXRptProperties = New MITAREXRptProperties
 		Dim mRptFSQLT() As Byte
@@ -267,7 +267,7 @@ Partial Public Module modReportListings
 		Dim mcRptFlds As MITAREXReportColumns()
 		Dim mRptType As MITAREXTransTSType()
 		Dim moRptTT As BelraVo()
-		Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim moCTrans As MITAREXTransType = New MITAREXTransType
 		Dim moCRptPrp As MITAREXRptProperties = New MITAREXRptProperties
 		Dim mRptFSQLT() As Byte
@@ -328,7 +328,7 @@ Partial Public Module modReportListings
 		
 		Dim moFMRpts As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
 		Dim mcRptFlds As MITAREXReportColumns()
-        Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim moCTrans As MITAREXTransType = New MITAREXTransType
         Dim moCRptPrp As MITAREXRptProperties = New MITAREXRptProperties
 
@@ -378,7 +378,7 @@ Partial Public Module modReportListings
 		
 		Dim moFMRpts As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
 		Dim mcRptFlds As MITAREXReportColumns()
-        Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim moCTrans As MITAREXTransType = New MITAREXTransType
         Dim moCRptPrp As MITAREXRptProperties = New MITAREXRptProperties
 
@@ -428,7 +428,7 @@ Partial Public Module modReportListings
 		
 		Dim moFMRpts As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
 		Dim mcRptFlds As MITAREXReportColumns()
-        Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim moCRpt As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim moCTrans As MITAREXTransType = New MITAREXTransType
         Dim moCRptPrp As MITAREXRptProperties = New MITAREXRptProperties
 

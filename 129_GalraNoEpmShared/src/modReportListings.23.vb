@@ -31,7 +31,7 @@ Partial Public Module modReportListings
 
         oRptColumns = Nothing
         objReport = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-                                           gcSecurity, gcTransMisc, Nothing, Nothing)
+                                           gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         'Open transaction class
         objTrans = New MITAREXTransType
@@ -117,7 +117,7 @@ Partial Public Module modReportListings
 
         oRptColumns = Nothing
         objReport = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-                                           gcSecurity, gcTransMisc, Nothing, Nothing)
+                                           gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         'Open transaction class
         objTrans = New MITAREXTransType
@@ -209,7 +209,7 @@ Partial Public Module modReportListings
 
         oRptColumns = Nothing
         objReport = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-                                           gcSecurity, gcTransMisc, Nothing, Nothing)
+                                           gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         'Open transaction class
         objTrans = New MITAREXTransType
@@ -279,7 +279,7 @@ Partial Public Module modReportListings
 
         oRptColumns = Nothing
         objReport = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-                                           gcSecurity, gcTransMisc, Nothing, Nothing)
+                                           gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         'Open transaction class
         objTrans = New MITAREXTransType
@@ -352,7 +352,7 @@ Partial Public Module modReportListings
         oRptColumns = Nothing
         oRptFilters = Nothing
         objReport = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-                                      gcSecurity, gcTransMisc, Nothing, Nothing)
+                                      gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         'Open transaction class
         objTrans = New MITAREXTransType
         oProp = New MITAREXRptProperties
@@ -467,7 +467,7 @@ Partial Public Module modReportListings
         oRptColumns = Nothing
         oRptFilters = Nothing
         objReport = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-                                           gcSecurity, gcTransMisc, Nothing, Nothing)
+                                           gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
 
         'Open transaction class
@@ -558,7 +558,7 @@ Partial Public Module modReportListings
         oRptColumns = Nothing
         oRptFilters = Nothing
         objReport = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, _
-                                           gcSecurity, gcTransMisc, Nothing, Nothing)
+                                           gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         'Open transaction class
         objTrans = New MITAREXTransType
         oProp = New MITAREXRptProperties

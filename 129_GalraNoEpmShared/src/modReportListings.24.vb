@@ -33,7 +33,7 @@ Partial Public Module modReportListings
         Dim cTempTables() As BelraVo = Nothing
         Dim cReportColumns() As MITAREXReportColumns = Nothing
         Dim cReportFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As New MITAREXTransType
         Dim RPropt As New MITAREXRptProperties
         Dim bRptFilterSQLType() As Byte = Nothing
@@ -121,7 +121,7 @@ Partial Public Module modReportListings
         Dim cTempTables() As BelraVo = Nothing
         Dim cReportColumns() As MITAREXReportColumns = Nothing
         Dim cReportFilterFields() As MITAREXRptFilterFields = Nothing
-        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As New MITAREXTransType
         Dim RPropt As New MITAREXRptProperties
         Dim bRptFilterSQLType() As Byte = Nothing
@@ -201,7 +201,7 @@ Partial Public Module modReportListings
         Dim cReportColumns() As MITAREXReportColumns = Nothing
         Dim cReportFilterFields() As MITAREXRptFilterFields = Nothing
 
-        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As New MITAREXTransType
         Dim RPropt As New MITAREXRptProperties
         Dim bRptFilterSQLType() As Byte = Nothing
@@ -287,7 +287,7 @@ CatchAllError:
     Public Sub MMRptEmployer()
         Dim Rpt As New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim cReportColumns() As MITAREXReportColumns = Nothing
-        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As New MITAREXTransType
         Dim RPropt As New MITAREXRptProperties
 
@@ -348,7 +348,7 @@ CatchAllError:
         Dim cTempTables() As BelraVo = Nothing
         Dim cTransSQL() As MITAREXTransTSType = Nothing
         Dim cReportColumns() As MITAREXReportColumns = Nothing
-        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As New MITAREXTransType
         Dim RPropt As New MITAREXRptProperties
         Dim bRptFilterSQLType() As Byte = Nothing
@@ -422,7 +422,7 @@ CatchAllError:
         Dim cTempTables() As BelraVo = Nothing
         Dim cTransSQL() As MITAREXTransTSType = Nothing
         Dim cReportColumns() As MITAREXReportColumns = Nothing
-        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As New MITAREXTransType
         Dim RPropt As New MITAREXRptProperties
         Dim bRptFilterSQLType() As Byte = Nothing
@@ -485,7 +485,7 @@ CatchAllError:
     Public Sub MMRptReportType()
         Dim Rpt As New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim cReportColumns() As MITAREXReportColumns = Nothing
-        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim Rprt As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As New MITAREXTransType
         Dim RPropt As New MITAREXRptProperties
 

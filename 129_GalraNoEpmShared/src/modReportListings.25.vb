@@ -27,7 +27,7 @@ Partial Public Module modReportListings
 		Dim oTempTable() As BelraVo = Nothing
 		Dim oReportColumn() As MITAREXReportColumns = Nothing
 		Dim oReportFilterSQLType() As Byte = Nothing
-		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim oTransType As MITAREXTransType = New MITAREXTransType
 		Dim oReportProperties As New MITAREXRptProperties
 
@@ -112,7 +112,7 @@ Partial Public Module modReportListings
 		Dim oTempTable() As BelraVo = Nothing
 		Dim oReportColumn() As MITAREXReportColumns = Nothing
 		Dim oReportFilterSQLType() As Byte = Nothing
-		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim oTransType As MITAREXTransType = New MITAREXTransType
 		Dim oReportProperties As New MITAREXRptProperties
 
@@ -188,7 +188,7 @@ Partial Public Module modReportListings
 		Dim oTempTable() As BelraVo = Nothing
 		Dim oReportColumn() As MITAREXReportColumns = Nothing
 		Dim oReportFilterSQLType() As Byte = Nothing
-		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim oTransType As MITAREXTransType = New MITAREXTransType
 		Dim oReportProperties As New MITAREXRptProperties
 
@@ -309,7 +309,7 @@ Error_Renamed:
 		Dim oReportColumn() As MITAREXReportColumns = Nothing
 		Dim oReportFilterFields() As MITAREXRptFilterFields = Nothing
 		Dim oReportFilterSQLType() As Byte = Nothing
-		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim oTransType As MITAREXTransType = New MITAREXTransType
 		Dim oReportProperties As New MITAREXRptProperties
 
@@ -450,7 +450,7 @@ Error_Renamed:
 		Dim oReportColumn() As MITAREXReportColumns = Nothing
 		Dim oReportFilterFields() As MITAREXRptFilterFields = Nothing
 		Dim oReportFilterSQLType() As Byte = Nothing
-		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim oTransType As MITAREXTransType = New MITAREXTransType
 		Dim oReportProperties As New MITAREXRptProperties
 
@@ -533,7 +533,7 @@ Error_Renamed:
 		Dim oReportColumn() As MITAREXReportColumns = Nothing
 		Dim oReportFilterFields() As MITAREXRptFilterFields = Nothing
 		Dim oReportFilterSQLType() As Byte = Nothing
-		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim oTransType As MITAREXTransType = New MITAREXTransType
 		Dim oReportProperties As New MITAREXRptProperties
 

@@ -16,7 +16,7 @@ Partial Public Module modReportListings
         Dim iStep As Int16
         Dim oTransType As New Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New Epm.Components.Reports.Properties.MITAREXRptProperties
-        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim gcClaimReports As New Epm.Components.Reports.Sql.Claims.MITAREXClaimRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim oTransSQL() As Epm.Components.Odbc.MITAREXTransTSType = Nothing
         Dim oTmpTbls() As Epm.Components.Reports.TempTables.BelraVo = Nothing
@@ -140,7 +140,7 @@ vbErrorHandler:
         '** RSS REPORT 8.27
         Dim oTransType As New Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New Epm.Components.Reports.Properties.MITAREXRptProperties
-        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim gcReportsFinancial As New GalraNo.Epm.Components.Reports.Sql.Financial.MITAREXFinancialRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc)
         Dim oTransSQL() As Epm.Components.Odbc.MITAREXTransTSType = Nothing
         Dim oTmpTbls() As Epm.Components.Reports.TempTables.BelraVo = Nothing
@@ -219,7 +219,7 @@ vbExit:
         Dim oTransSQL() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType = Nothing
         Dim oTmpTbls() As GalraNo.Epm.Components.Reports.TempTables.BelraVo = Nothing
         Dim oReportCols() As Epm.Components.Reports.Columns.MITAREXReportColumns = Nothing
-        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
         Dim tFilterType() As Byte = Nothing
@@ -311,7 +311,7 @@ vbExit:
         Dim oTransSQL() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType = Nothing
         Dim oTmpTbls() As GalraNo.Epm.Components.Reports.TempTables.BelraVo = Nothing
         Dim oReportCols() As Epm.Components.Reports.Columns.MITAREXReportColumns = Nothing
-        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
         Dim tFilterType() As Byte = Nothing
@@ -391,7 +391,7 @@ vbExit:
     Public Sub MMRptConvertInProgress(ByRef sTmpTbl As String, ByRef reportName As String, Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
         Dim oTransType As New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
-        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim gcReportsFinancial As New GalraNo.Epm.Components.Reports.Sql.Financial.MITAREXFinancialRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc)
 
         Dim oTransSQL() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType = Nothing

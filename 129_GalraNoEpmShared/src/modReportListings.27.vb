@@ -57,7 +57,7 @@ Partial Public Module modReportListings
     '-------------------------------+
     ' Report Designer Instantiation +
     '-------------------------------+
-    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
     Dim enmTransType As MITAREXTransType = New MITAREXTransType
     Dim oRptProperties As MITAREXRptProperties = New MITAREXRptProperties
@@ -76,7 +76,7 @@ Partial Public Module modReportListings
     End If
 
     ' Temp Tables + Columns + Filter Field Information
-    InitPass(oRptMgr)
+    InitPass(CObj(oRptMgr))
 
     ' Keep the report-specific call ahead of the getters and the TransType read, as in every
     ' launcher here. The local arrays start as Nothing and are handed to the getters below.
@@ -105,7 +105,7 @@ Partial Public Module modReportListings
       .DrillType = CType(85, Byte)
     End With
 
-    InitPass(oRptDesigner)
+    InitPass(CObj(oRptDesigner))
     With oRptDesigner
       .MDIParent = CObj(GetParentForm)
 
@@ -157,7 +157,7 @@ Partial Public Module modReportListings
     '-------------------------------+
     ' Report Designer Instantiation +
     '-------------------------------+
-    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
     Dim enmTransType As MITAREXTransType = New MITAREXTransType
     Dim oRptProperties As MITAREXRptProperties = New MITAREXRptProperties
@@ -173,7 +173,7 @@ Partial Public Module modReportListings
     End If
 
     ' Temp Tables + Columns + Filter Field Information
-    InitPass(oRptMgr)
+    InitPass(CObj(oRptMgr))
 
     With oRptMgr
       ' Trans
@@ -201,7 +201,7 @@ Partial Public Module modReportListings
       .ReportLevel = ReportLevelOfDetail.Detail
     End With
 
-    InitPass(oRptDesigner)
+    InitPass(CObj(oRptDesigner))
     With oRptDesigner
       .MDIParent = CObj(GetParentForm)
 
@@ -258,7 +258,7 @@ Partial Public Module modReportListings
     '-------------------------------+
     ' Report Designer Instantiation +
     '-------------------------------+
-    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
     Dim enmTransType As MITAREXTransType = New MITAREXTransType
     Dim oRptProperties As MITAREXRptProperties = New MITAREXRptProperties
@@ -285,7 +285,7 @@ Partial Public Module modReportListings
     End If
 
     ' Temp Tables + Columns + Filter Field Information
-    InitPass(oRptMgr)
+    InitPass(CObj(oRptMgr))
 
     ' The title picks the manager call by exact match. "Data Maintenance Report - Misc" and
     ' "Data Maintenance Report - History Status" each have their own call. Any other title,
@@ -329,7 +329,7 @@ Partial Public Module modReportListings
 
     End With
 
-    InitPass(oRptDesigner)
+    InitPass(CObj(oRptDesigner))
     With oRptDesigner
       .MDIParent = CObj(GetParentForm)
 
@@ -390,7 +390,7 @@ Partial Public Module modReportListings
     '-------------------------------+
     ' Report Designer Instantiation +
     '-------------------------------+
-    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
     ' This launcher calls MMStartReport before MMUseReportServer, the reverse of every other
     ' routine in this module. It also passes the server check "DM Audit Log" rather than the
@@ -404,7 +404,7 @@ Partial Public Module modReportListings
       Exit Sub
     End If
 
-    InitPass(oRptMgr)
+    InitPass(CObj(oRptMgr))
 
     With oRptMgr
       ' Trans
@@ -429,7 +429,7 @@ Partial Public Module modReportListings
       .ReportType = CType(8, Byte)
     End With
 
-    InitPass(oRptDesigner)
+    InitPass(CObj(oRptDesigner))
     With oRptDesigner
       .MDIParent = CObj(GetParentForm)
 
@@ -480,7 +480,7 @@ Partial Public Module modReportListings
     '-------------------------------+
     ' Report Designer Instantiation +
     '-------------------------------+
-    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
     Dim enmTransType As MITAREXTransType = New MITAREXTransType
     Dim oRptProperties As MITAREXRptProperties = New MITAREXRptProperties
@@ -499,7 +499,7 @@ Partial Public Module modReportListings
     End If
 
     ' Temp Tables + Columns + Filter Field Information
-    InitPass(oRptMgr)
+    InitPass(CObj(oRptMgr))
 
     With oRptMgr
       ' Trans
@@ -527,7 +527,7 @@ Partial Public Module modReportListings
       .ReportType = CType(5, Byte)
     End With
 
-    InitPass(oRptDesigner)
+    InitPass(CObj(oRptDesigner))
     With oRptDesigner
       .MDIParent = CObj(GetParentForm)
 
@@ -578,7 +578,7 @@ Partial Public Module modReportListings
     '-------------------------------+
     ' Report Designer Instantiation +
     '-------------------------------+
-    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
     Dim enmTransType As MITAREXTransType = New MITAREXTransType
     Dim oRptProperties As MITAREXRptProperties = New MITAREXRptProperties
@@ -593,7 +593,7 @@ Partial Public Module modReportListings
     End If
 
     ' Report Columns + Trans SQL
-    InitPass(oRptMgr)
+    InitPass(CObj(oRptMgr))
 
     With oRptMgr
       ' Trans
@@ -611,7 +611,7 @@ Partial Public Module modReportListings
       .ReportType = CType(10, Byte)
     End With
 
-    InitPass(oRptDesigner)
+    InitPass(CObj(oRptDesigner))
     With oRptDesigner
       .MDIParent = CObj(GetParentForm)
 
@@ -662,7 +662,7 @@ Partial Public Module modReportListings
     '-------------------------------+
     ' Report Designer Instantiation +
     '-------------------------------+
-    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oRptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
     Dim enmTransType As MITAREXTransType = New MITAREXTransType
     Dim oRptProperties As MITAREXRptProperties = New MITAREXRptProperties
@@ -677,7 +677,7 @@ Partial Public Module modReportListings
       Exit Sub
     End If
 
-    InitPass(oRptMgr)
+    InitPass(CObj(oRptMgr))
 
     With oRptMgr
       ' Trans
@@ -722,7 +722,7 @@ Partial Public Module modReportListings
       End If
     End With
 
-    InitPass(oRptDesigner)
+    InitPass(CObj(oRptDesigner))
     With oRptDesigner
       .MDIParent = CObj(GetParentForm)
 

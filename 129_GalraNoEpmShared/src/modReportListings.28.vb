@@ -24,7 +24,7 @@ Partial Public Module modReportListings
         Dim oReportColumns As Components.Reports.Columns.MITAREXReportColumns() = Nothing
         ' The designer is built with the same shared components as the report set, plus gcODBCRS.
         ' The last two arguments are Nothing in every report here.
-        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As Components.Odbc.MITAREXTransType = New Components.Odbc.MITAREXTransType
         Dim oRptProps As Components.Reports.Properties.MITAREXRptProperties = New Components.Reports.Properties.MITAREXRptProperties
         ' Filled by ReportFilterSQLType on the report set and passed to the designer as it comes
@@ -111,7 +111,7 @@ Partial Public Module modReportListings
         Dim oTransSQLType As Components.Odbc.MITAREXTransTSType() = Nothing
         Dim oTempTblDef As Components.Reports.TempTables.BelraVo() = Nothing
         Dim oReportColumns As Components.Reports.Columns.MITAREXReportColumns() = Nothing
-        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As Components.Odbc.MITAREXTransType = New Components.Odbc.MITAREXTransType
         Dim oRptProps As Components.Reports.Properties.MITAREXRptProperties = New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterSQLType() As Byte = Nothing
@@ -196,7 +196,7 @@ Partial Public Module modReportListings
         Dim oTransSQLType As Components.Odbc.MITAREXTransTSType() = Nothing
         Dim oTempTblDef As Components.Reports.TempTables.BelraVo() = Nothing
         Dim oReportColumns As Components.Reports.Columns.MITAREXReportColumns() = Nothing
-        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As Components.Odbc.MITAREXTransType = New Components.Odbc.MITAREXTransType
         Dim oRptProps As Components.Reports.Properties.MITAREXRptProperties = New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterSQLType() As Byte = Nothing
@@ -272,7 +272,7 @@ Partial Public Module modReportListings
         Dim oTempTblDef As Components.Reports.TempTables.BelraVo() = Nothing
         Dim oReportColumns As Components.Reports.Columns.MITAREXReportColumns() = Nothing
         Dim oReportFilterFields As Components.Reports.FilterFields.MITAREXRptFilterFields() = Nothing
-        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As Components.Odbc.MITAREXTransType = New Components.Odbc.MITAREXTransType
         Dim oRptProps As Components.Reports.Properties.MITAREXRptProperties = New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterSQLType() As Byte = Nothing
@@ -356,7 +356,7 @@ Partial Public Module modReportListings
         Dim oTempTblDef As Components.Reports.TempTables.BelraVo() = Nothing
         Dim oReportColumns As Components.Reports.Columns.MITAREXReportColumns() = Nothing
         Dim oReportFilterFields As Components.Reports.FilterFields.MITAREXRptFilterFields() = Nothing
-        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As Components.Odbc.MITAREXTransType = New Components.Odbc.MITAREXTransType
         Dim oRptProps As Components.Reports.Properties.MITAREXRptProperties = New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterSQLType() As Byte = Nothing
@@ -437,7 +437,7 @@ Partial Public Module modReportListings
         Dim oTempTblDef As Components.Reports.TempTables.BelraVo() = Nothing
         Dim oReportColumns As Components.Reports.Columns.MITAREXReportColumns() = Nothing
         Dim oReportFilterFields As Components.Reports.FilterFields.MITAREXRptFilterFields() = Nothing
-        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As Components.Odbc.MITAREXTransType = New Components.Odbc.MITAREXTransType
         Dim oRptProps As Components.Reports.Properties.MITAREXRptProperties = New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterSQLType() As Byte = Nothing
@@ -516,7 +516,7 @@ Partial Public Module modReportListings
         Dim oTempTblDef As Components.Reports.TempTables.BelraVo() = Nothing
         Dim oReportColumns As Components.Reports.Columns.MITAREXReportColumns() = Nothing
         Dim oReportFilterFields As Components.Reports.FilterFields.MITAREXRptFilterFields() = Nothing
-        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As Components.Odbc.MITAREXTransType = New Components.Odbc.MITAREXTransType
         Dim oRptProps As Components.Reports.Properties.MITAREXRptProperties = New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterSQLType() As Byte = Nothing

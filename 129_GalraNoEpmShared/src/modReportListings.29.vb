@@ -29,7 +29,7 @@ Partial Public Module modReportListings
 		Dim ReportTempTables() As BelraVo = Nothing
 		Dim ReportColumns() As MITAREXReportColumns = Nothing
 		Dim ReportFilterSort() As Byte
-		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim ReportType As MITAREXTransType = New MITAREXTransType
 		Dim ReportProperties As MITAREXRptProperties = New MITAREXRptProperties
 		' Erase leaves the array as Nothing, so nothing stale reaches ReportFilterSQLType.
@@ -143,7 +143,7 @@ ErrorHandler:
 		
 		Dim ReportFileMaint As MITAREXFileMaintRpts = New MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
 		Dim ReportColumns() As MITAREXReportColumns = Nothing
-		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim ReportType As MITAREXTransType = New MITAREXTransType
 		Dim ReportProperties As MITAREXRptProperties = New MITAREXRptProperties
 		
@@ -232,7 +232,7 @@ ErrorHandler:
 		Dim ReportColumns() As MITAREXReportColumns = Nothing
 		Dim ReportFilter() As MITAREXRptFilterFields = Nothing
 		Dim ReportFilterSort() As Byte
-		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim ReportType As MITAREXTransType = New MITAREXTransType
 		Dim ReportProperties As MITAREXRptProperties = New MITAREXRptProperties
 		Erase ReportFilterSort
@@ -349,7 +349,7 @@ ErrorHandler:
 		Dim ReportColumns() As MITAREXReportColumns = Nothing
 		Dim ReportFilter() As MITAREXRptFilterFields = Nothing
 		Dim ReportFilterSort() As Byte
-		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim ReportType As MITAREXTransType = New MITAREXTransType
 		Dim ReportProperties As MITAREXRptProperties = New MITAREXRptProperties
 		Erase ReportFilterSort
@@ -641,7 +641,7 @@ ErrorHandler:
 		Dim ReportTempTables() As BelraVo = Nothing
 		Dim ReportColumns() As MITAREXReportColumns = Nothing
 		Dim ReportFilterSort() As Byte
-		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim ReportDes As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim ReportType As MITAREXTransType = New MITAREXTransType
 		Dim ReportProperties As MITAREXRptProperties = New MITAREXRptProperties
 		Erase ReportFilterSort

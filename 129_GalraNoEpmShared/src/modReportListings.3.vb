@@ -33,7 +33,7 @@ Partial Public Module modReportListings
         Dim FFields() As MITAREXRptFilterFields
         Dim fsrt() As Byte
         Dim RptDes As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity,
-                                           gcTransMisc, Nothing, Nothing)
+                                           gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As MITAREXTransType = New MITAREXTransType
         Dim RptProp As New MITAREXRptProperties
 
@@ -125,7 +125,7 @@ Partial Public Module modReportListings
         Dim FFields() As MITAREXRptFilterFields
         Dim fsrt() As Byte
         Dim RptDes As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity,
-                                           gcTransMisc, Nothing, Nothing)
+                                           gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As MITAREXTransType = New MITAREXTransType
         Dim RptProp As New MITAREXRptProperties
 
@@ -203,7 +203,7 @@ Partial Public Module modReportListings
         Dim FFields() As MITAREXRptFilterFields
         Dim fsrt() As Byte
         Dim RptDes As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity,
-                                           gcTransMisc, Nothing, Nothing)
+                                           gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As MITAREXTransType = New MITAREXTransType
         Dim RptProp As New MITAREXRptProperties
 
@@ -281,7 +281,7 @@ Partial Public Module modReportListings
         Dim FFields() As MITAREXRptFilterFields
         Dim fsrt() As Byte
         Dim RptDes As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity,
-                                           gcTransMisc, Nothing, Nothing)
+                                           gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As MITAREXTransType = New MITAREXTransType
         Dim RptProp As New MITAREXRptProperties
 
@@ -357,7 +357,7 @@ Partial Public Module modReportListings
         Dim Cols() As MITAREXReportColumns
         Dim fsrt() As Byte
         Dim RptDes As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity,
-                                           gcTransMisc, Nothing, Nothing)
+                                           gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As MITAREXTransType = New MITAREXTransType
         Dim RptProp As New MITAREXRptProperties
         TransSQL = Nothing
@@ -427,7 +427,7 @@ Partial Public Module modReportListings
         Dim FFields() As MITAREXRptFilterFields
         Dim fsrt() As Byte
         Dim RptDes As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity,
-                                           gcTransMisc, Nothing, Nothing)
+                                           gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As MITAREXTransType = New MITAREXTransType
         Dim RptProp As New MITAREXRptProperties
 
@@ -501,7 +501,7 @@ Partial Public Module modReportListings
         Dim FFields() As MITAREXRptFilterFields
         Dim fsrt() As Byte
         Dim RptDes As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity,
-                                           gcTransMisc, Nothing, Nothing)
+                                           gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim Trans As MITAREXTransType = New MITAREXTransType
         Dim RptProp As New MITAREXRptProperties
         Dim sReptName As String

@@ -19,7 +19,7 @@ Partial Public Module modReportListings
 
         Dim oRpts As New Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim ReportColumns() As MITAREXReportColumns = Nothing
-        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oRptTrans As New Epm.Components.Odbc.MITAREXTransType
         Dim oRptProp As New Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -77,7 +77,7 @@ Cleanup:
 
         Dim oRpts As New Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim ReportColumns() As MITAREXReportColumns = Nothing
-        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oRptTrans As New Epm.Components.Odbc.MITAREXTransType
         Dim oRptProp As New Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -127,7 +127,7 @@ Cleanup:
 
         Dim oRpts As New Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim ReportColumns() As MITAREXReportColumns = Nothing
-        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oRptTrans As New Epm.Components.Odbc.MITAREXTransType
         Dim oRptProp As New Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -176,7 +176,7 @@ Cleanup:
 
         Dim oRpts As New Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim ReportColumns() As MITAREXReportColumns = Nothing
-        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oRptTrans As New Epm.Components.Odbc.MITAREXTransType
         Dim oRptProp As New Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -225,7 +225,7 @@ Cleanup:
 
         Dim oRpts As New Epm.Components.Reports.Sql.FileMaintenance.MITAREXFileMaintRpts(gcMisc, gcODBC, gcPlayBook, gcEventSettings, gcSecurity)
         Dim ReportColumns() As MITAREXReportColumns = Nothing
-        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oRptTrans As New Epm.Components.Odbc.MITAREXTransType
         Dim oRptProp As New Epm.Components.Reports.Properties.MITAREXRptProperties
 
@@ -277,7 +277,7 @@ Cleanup:
         Dim ReportSQL() As Epm.Components.Odbc.MITAREXTransTSType = Nothing
         Dim ReportTempTables() As BelraVo = Nothing
         Dim ReportColumns() As MITAREXReportColumns = Nothing
-        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oRptTrans As New Epm.Components.Odbc.MITAREXTransType
         Dim oRptProp As New Epm.Components.Reports.Properties.MITAREXRptProperties
         Dim ReportFilterSqlType() As Byte = Nothing
@@ -344,7 +344,7 @@ Cleanup:
         Dim ReportSQL() As Epm.Components.Odbc.MITAREXTransTSType = Nothing
         Dim ReportTempTables() As BelraVo = Nothing
         Dim ReportColumns() As MITAREXReportColumns = Nothing
-        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oRptTrans As New Epm.Components.Odbc.MITAREXTransType
         Dim oRptProp As New Epm.Components.Reports.Properties.MITAREXRptProperties
         Dim ReportFilterSqlType() As Byte = Nothing
@@ -426,7 +426,7 @@ Cleanup:
         Dim ReportSQL() As Epm.Components.Odbc.MITAREXTransTSType = Nothing
         Dim ReportTempTables() As BelraVo = Nothing
         Dim ReportColumns() As MITAREXReportColumns = Nothing
-        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oRptDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oRptTrans As New Epm.Components.Odbc.MITAREXTransType
         Dim oRptProp As New Epm.Components.Reports.Properties.MITAREXRptProperties
         Dim ReportFilterSqlType() As Byte = Nothing

@@ -25,7 +25,7 @@ Partial Public Module modReportListings
         Dim tblReportSQL() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType = Nothing
         Dim tblTempTable() As R.TempTables.BelraVo = Nothing
         Dim tblReportColumns() As R.Columns.MITAREXReportColumns = Nothing
-        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTrans As New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New R.Properties.MITAREXRptProperties
         Dim rptFilterSQLType() As Byte = Nothing
@@ -104,7 +104,7 @@ Partial Public Module modReportListings
         Dim tblTempTable() As R.TempTables.BelraVo = Nothing
         Dim tblReportColumns() As R.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As R.FilterFields.MITAREXRptFilterFields = Nothing
-        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTrans As New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New R.Properties.MITAREXRptProperties
         Dim rptFilterSQLType() As Byte = Nothing
@@ -209,7 +209,7 @@ ERROR_HANDLER:
         Dim tblTempTable() As R.TempTables.BelraVo = Nothing
         Dim tblReportColumns() As R.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As R.FilterFields.MITAREXRptFilterFields = Nothing
-        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTrans As New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New R.Properties.MITAREXRptProperties
         Dim rptFilterSQLType() As Byte = Nothing
@@ -302,7 +302,7 @@ ERROR_HANDLER:
         Dim tblTempTable() As R.TempTables.BelraVo = Nothing
         Dim tblReportColumns() As R.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As R.FilterFields.MITAREXRptFilterFields = Nothing
-        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTrans As New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New R.Properties.MITAREXRptProperties
         Dim rptFilterSQLType() As Byte = Nothing
@@ -396,7 +396,7 @@ ERROR_HANDLER:
         Dim tblTempTable() As R.TempTables.BelraVo = Nothing
         Dim tblReportColumns() As R.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As R.FilterFields.MITAREXRptFilterFields = Nothing
-        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTrans As New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New R.Properties.MITAREXRptProperties
         Dim rptFilterSQLType() As Byte = Nothing
@@ -487,7 +487,7 @@ ERROR_HANDLER:
         Dim tblReportSQL() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType = Nothing
         Dim tblTempTable() As R.TempTables.BelraVo = Nothing
         Dim tblReportColumns() As R.Columns.MITAREXReportColumns = Nothing
-        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim cReportDesigner As New GalraNo.Shared.ReportDesigner.SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim cTrans As New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New R.Properties.MITAREXRptProperties
         Dim rptFilterSQLType() As Byte = Nothing

@@ -13,7 +13,7 @@ Partial Public Module modReportListings
         Dim tTSType()       As Odbc.MITAREXTransTSType = Nothing
         Dim tTempTables()   As Components.Reports.TempTables.BelraVo = Nothing
         Dim tColumns()      As Components.Reports.Columns.MITAREXReportColumns = Nothing
-        Dim oReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans          As New Odbc.MITAREXTransType 'related to transtype enum
         Dim oProperties     As New Properties.MITAREXRptProperties
         Dim ReportFltrSQLTyp() As Byte = Nothing
@@ -122,7 +122,7 @@ Partial Public Module modReportListings
         Dim tTSType()       As Odbc.MITAREXTransTSType = Nothing
         Dim tTempTables()   As Components.Reports.TempTables.BelraVo = Nothing
         Dim tColumns()      As Components.Reports.Columns.MITAREXReportColumns = Nothing
-        Dim oReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans          As New Odbc.MITAREXTransType 'related to transtype enum
         Dim oProperties     As New Properties.MITAREXRptProperties
         Dim ReportFltrSQLTyp() As Byte = Nothing
@@ -226,7 +226,7 @@ Partial Public Module modReportListings
         Dim lTempTables() As Components.Reports.TempTables.BelraVo = Nothing
         Dim lColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim lFilters() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
-        Dim lReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As New Odbc.MITAREXTransType
         Dim oProperties As New Properties.MITAREXRptProperties
         Dim sReportFilterSQLType() As Byte = Nothing
@@ -297,7 +297,7 @@ Partial Public Module modReportListings
         Dim lTempTables() As Components.Reports.TempTables.BelraVo = Nothing
         Dim lColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim lFilters() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
-        Dim lReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As New Odbc.MITAREXTransType
         Dim oProperties As New Properties.MITAREXRptProperties
         Dim sReportFilterSQLType() As Byte = Nothing
@@ -381,7 +381,7 @@ Partial Public Module modReportListings
         Dim lTempTables() As Components.Reports.TempTables.BelraVo = Nothing
         Dim lColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim lFilters() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
-        Dim lReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As New Odbc.MITAREXTransType
         Dim oProperties As New Properties.MITAREXRptProperties
         Dim sReportFilterSQLType() As Byte = Nothing
@@ -463,7 +463,7 @@ Partial Public Module modReportListings
         Dim lTempTables() As Components.Reports.TempTables.BelraVo = Nothing
         Dim lColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim lFilters() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
-        Dim lReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lReportDesigner As New ReportDesigner.SydeNia(gcMisc, gcODBC, gcOdbcRs, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As New Odbc.MITAREXTransType
         Dim oProperties As New Properties.MITAREXRptProperties
         Dim sReportFilterSQLType() As Byte = Nothing

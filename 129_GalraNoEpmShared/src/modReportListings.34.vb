@@ -33,7 +33,7 @@ Partial Public Module modReportListings
         Dim strReportColumns() As MITAREXReportColumns
         Dim strReportFilterFields() As MITAREXRptFilterFields
         Dim bytFilterSQLType() As Byte
-        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim m_oTrans As New MITAREXTransType
         Dim m_oReportProperties As New MITAREXRptProperties
         Dim bytReportSQL() As Byte
@@ -129,7 +129,7 @@ Partial Public Module modReportListings
         Dim strReportColumns() As MITAREXReportColumns
         Dim strReportFilterFields() As MITAREXRptFilterFields
         Dim bytFilterSQLType() As Byte
-        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim m_oTrans As New MITAREXTransType
         Dim m_oReportProperties As New MITAREXRptProperties
         Dim bytReportSQL() As Byte
@@ -211,7 +211,7 @@ Partial Public Module modReportListings
         Dim strReportColumns() As MITAREXReportColumns
         Dim strReportFilterFields() As MITAREXRptFilterFields
         Dim bytFilterSQLType() As Byte
-        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim m_oTrans As New MITAREXTransType
         Dim m_oReportProperties As New MITAREXRptProperties
         Dim bytReportSQL() As Byte
@@ -290,7 +290,7 @@ Partial Public Module modReportListings
         Dim strReportColumns() As MITAREXReportColumns
         Dim strReportFilterFields() As MITAREXRptFilterFields
         Dim bytFilterSQLType() As Byte
-        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim m_oTrans As New MITAREXTransType
         Dim m_oReportProperties As New MITAREXRptProperties
         Dim bytReportSQL() As Byte
@@ -363,7 +363,7 @@ Partial Public Module modReportListings
         Dim strReportColumns() As MITAREXReportColumns
         Dim strReportFilterFields() As MITAREXRptFilterFields
         Dim bytFilterSQLType() As Byte
-        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim m_oTrans As New MITAREXTransType
         Dim m_oReportProperties As New MITAREXRptProperties
         Dim bytReportSQL() As Byte
@@ -437,7 +437,7 @@ Partial Public Module modReportListings
         Dim strReportColumns() As MITAREXReportColumns
         Dim strReportFilterFields() As MITAREXRptFilterFields
         Dim bytFilterSQLType() As Byte
-        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim m_oTrans As New MITAREXTransType
         Dim m_oReportProperties As New MITAREXRptProperties
         Dim bytReportSQL() As Byte
@@ -512,7 +512,7 @@ Partial Public Module modReportListings
         Dim strReportColumns() As MITAREXReportColumns
         Dim strReportFilterFields() As MITAREXRptFilterFields
         Dim bytFilterSQLType() As Byte
-        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim m_oReport As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim m_oTrans As New MITAREXTransType
         Dim m_oReportProperties As New MITAREXRptProperties
         Dim bytReportSQL() As Byte

@@ -38,7 +38,7 @@ Partial Public Module modReportListings
 		Dim Sqls() As MITAREXTransTSType
 		Dim FilterSQLType() As Byte
 		
-		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim Trans As New MITAREXTransType
 		Dim RptProperties As New MITAREXRptProperties
 		
@@ -139,7 +139,7 @@ Partial Public Module modReportListings
 		Dim Sqls() As MITAREXTransTSType
 		Dim FilterSQLType() As Byte
 		
-		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim Trans As New MITAREXTransType
 		Dim RptProperties As New MITAREXRptProperties
 		
@@ -221,7 +221,7 @@ Partial Public Module modReportListings
 		Dim Sqls() As MITAREXTransTSType
 		Dim FilterSQLType() As Byte
 		
-		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim Trans As New MITAREXTransType
 		Dim RptProperties As New MITAREXRptProperties
 		
@@ -302,7 +302,7 @@ Partial Public Module modReportListings
 		Dim Sqls() As MITAREXTransTSType
 		Dim FilterSQLType() As Byte
 		
-		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim Trans As New MITAREXTransType
 		Dim RptProperties As New MITAREXRptProperties
 		
@@ -386,7 +386,7 @@ Partial Public Module modReportListings
 		Dim Sqls() As MITAREXTransTSType
 		Dim FilterSQLType() As Byte
 		
-		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim Trans As New MITAREXTransType
 		Dim RptProperties As New MITAREXRptProperties
 		
@@ -466,7 +466,7 @@ Partial Public Module modReportListings
 		Dim Sqls() As MITAREXTransTSType
 		Dim FilterSQLType() As Byte
 		
-		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim Trans As New MITAREXTransType
 		Dim RptProperties As New MITAREXRptProperties
 		
@@ -549,7 +549,7 @@ Partial Public Module modReportListings
 		Dim Sqls() As MITAREXTransTSType = Nothing
 		Dim FilterSQLType() As Byte
 		
-		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+		Dim rptDesigner As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 		Dim Trans As New MITAREXTransType
 		Dim RptProperties As New MITAREXRptProperties
 		

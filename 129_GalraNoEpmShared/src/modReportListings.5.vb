@@ -27,7 +27,7 @@ Partial Public Module modReportListings
         Dim laReportColumns() As Columns.MITAREXReportColumns = Nothing
         Dim laFilterFields() As FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         Dim lcTrans As New MITAREXTransType
         Dim lcRptProp As New MITAREXRptProperties
@@ -134,7 +134,7 @@ Partial Public Module modReportListings
         Dim laReportColumns() As Columns.MITAREXReportColumns = Nothing
         Dim laFilterFields() As FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         Dim lcTrans As New MITAREXTransType
         Dim lcRptProp As New MITAREXRptProperties
@@ -223,7 +223,7 @@ Partial Public Module modReportListings
         Dim laReportColumns() As Columns.MITAREXReportColumns = Nothing
         Dim laFilterFields() As FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         Dim lcTrans As New MITAREXTransType
         Dim lcRptProp As New MITAREXRptProperties
@@ -309,7 +309,7 @@ Partial Public Module modReportListings
         Dim laReportColumns() As Columns.MITAREXReportColumns = Nothing
         Dim laFilterFields() As FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         Dim lcTrans As New MITAREXTransType
         Dim lcRptProp As New MITAREXRptProperties
@@ -396,7 +396,7 @@ Partial Public Module modReportListings
         Dim laReportColumns() As Columns.MITAREXReportColumns = Nothing
         Dim laFilterFields() As FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         Dim lcTrans As New MITAREXTransType
         Dim lcRptProp As New MITAREXRptProperties
@@ -487,7 +487,7 @@ Partial Public Module modReportListings
         Dim laReportColumns() As Columns.MITAREXReportColumns = Nothing
         Dim laFilterFields() As FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim lcRptDesign As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         Dim lcTrans As New MITAREXTransType
         Dim lcRptProp As New MITAREXRptProperties

@@ -45,7 +45,7 @@ Partial Public Module modReportListings
         lvTempTables = Nothing
         lvReportCols = Nothing
         lvFilterFields = Nothing
-        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         lcTransType = New MITAREXTransType
         lcRptProperties = New MITAREXRptProperties
         lvSQLFilterTypes = Nothing
@@ -136,7 +136,7 @@ Partial Public Module modReportListings
         lvTempTables = Nothing
         lvReportCols = Nothing
         lvFilterFields = Nothing
-        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         lcTransType = New MITAREXTransType
         lcRptProperties = New MITAREXRptProperties
         lvSQLFilterTypes = Nothing
@@ -216,7 +216,7 @@ Partial Public Module modReportListings
         lvTempTables = Nothing
         lvReportCols = Nothing
         lvFilterFields = Nothing
-        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         lcTransType = New MITAREXTransType
         lcRptProperties = New MITAREXRptProperties
         lvSQLFilterTypes = Nothing
@@ -296,7 +296,7 @@ Partial Public Module modReportListings
         lvTempTables = Nothing
         lvReportCols = Nothing
         lvFilterFields = Nothing
-        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         lcTransType = New MITAREXTransType
         lcRptProperties = New MITAREXRptProperties
         lvSQLFilterTypes = Nothing
@@ -376,7 +376,7 @@ Partial Public Module modReportListings
         lvTempTables = Nothing
         lvReportCols = Nothing
         lvFilterFields = Nothing
-        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         lcTransType = New MITAREXTransType
         lcRptProperties = New MITAREXRptProperties
         lvSQLFilterTypes = Nothing
@@ -461,7 +461,7 @@ Partial Public Module modReportListings
         lvSQLFilterTypes = Nothing
         ' The designer is created before the report-server check, in the same way as the other
         ' listings, but it is only configured and shown when MMStartReport returns True.
-        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        lrReportDesigner = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         If MMUseReportServer(5, "Charges") Then Exit Sub
         If MMStartReport("Charges") Then
 

@@ -51,7 +51,7 @@ Partial Public Module modReportListings
     Dim ReportTransType As New MITAREXTransType
     Dim ReportProperties As New MITAREXRptProperties
     Dim FilterSQLType() As Byte = Nothing
-    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
     ' When MMUseReportServer returns True the sub exits here: MMStartReport is never called, no
     ' designer opens, and the cleanup at the end is skipped.
@@ -132,7 +132,7 @@ Partial Public Module modReportListings
     Dim TempTables() As BelraVo = Nothing
     Dim Columns() As MITAREXReportColumns = Nothing
     Dim FilterFields() As MITAREXRptFilterFields = Nothing
-    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim ReportTransType As New MITAREXTransType
     Dim ReportProperties As New MITAREXRptProperties
     Dim FilterSQLType() As Byte = Nothing
@@ -197,7 +197,7 @@ Partial Public Module modReportListings
     Dim TempTables() As BelraVo = Nothing
     Dim Columns() As MITAREXReportColumns = Nothing
     Dim FilterFields() As MITAREXRptFilterFields = Nothing
-    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim ReportTransType As New MITAREXTransType
     Dim ReportProperties As New MITAREXRptProperties
     Dim FilterSQLType() As Byte = Nothing
@@ -264,7 +264,7 @@ Partial Public Module modReportListings
     Dim TempTables() As BelraVo = Nothing
     Dim Columns() As MITAREXReportColumns = Nothing
     Dim FilterFields() As MITAREXRptFilterFields = Nothing
-    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim ReportTransType As New MITAREXTransType
     Dim ReportProperties As New MITAREXRptProperties
     Dim FilterSQLType() As Byte = Nothing
@@ -347,7 +347,7 @@ Partial Public Module modReportListings
     Dim TempTables() As BelraVo = Nothing
     Dim Columns() As MITAREXReportColumns = Nothing
     Dim FilterFields() As MITAREXRptFilterFields = Nothing
-    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim ReportTransType As New MITAREXTransType
     Dim ReportProperties As New MITAREXRptProperties
     Dim FilterSQLType() As Byte = Nothing
@@ -410,7 +410,7 @@ Partial Public Module modReportListings
     Dim TempTables() As BelraVo = Nothing
     Dim Columns() As MITAREXReportColumns = Nothing
     Dim FilterFields() As MITAREXRptFilterFields = Nothing
-    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim Report As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim ReportTransType As New MITAREXTransType
     Dim ReportProperties As New MITAREXRptProperties
     Dim FilterSQLType() As Byte = Nothing

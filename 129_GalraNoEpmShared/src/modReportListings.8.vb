@@ -32,7 +32,7 @@ Partial Public Module modReportListings
         Dim oColumns As MITAREXReportColumns()
         Dim oFilters As MITAREXRptFilterFields()
         Dim sFilterTypes As Byte()
-        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As New MITAREXTransType
         Dim oProps As New MITAREXRptProperties
         Dim lUsing As Short
@@ -126,7 +126,7 @@ Partial Public Module modReportListings
         Dim oColumns As MITAREXReportColumns()
         Dim oFilters As MITAREXRptFilterFields()
         Dim sFilterTypes As Byte()
-        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As New MITAREXTransType
         Dim oProps As New MITAREXRptProperties
         Dim lUsing As Short
@@ -211,7 +211,7 @@ Partial Public Module modReportListings
         Dim oColumns As MITAREXReportColumns()
         Dim oFilters As MITAREXRptFilterFields()
         Dim sFilterTypes As Byte()
-        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As New MITAREXTransType
         Dim oProps As New MITAREXRptProperties
         Dim lUsing As Short
@@ -298,7 +298,7 @@ Partial Public Module modReportListings
         Dim oColumns As MITAREXReportColumns()
         Dim oFilters As MITAREXRptFilterFields()
         Dim sFilterTypes As Byte()
-        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As New MITAREXTransType
         Dim oProps As New MITAREXRptProperties
         Dim lUsing As Short
@@ -382,7 +382,7 @@ Partial Public Module modReportListings
         Dim oSQL As MITAREXTransTSType()
         Dim oTTab As BelraVo()
         Dim oColumns As MITAREXReportColumns()
-        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
 
         Dim oTransType As New MITAREXTransType
         Dim oProps As New MITAREXRptProperties
@@ -512,7 +512,7 @@ Partial Public Module modReportListings
         Dim oSQL As MITAREXTransTSType()
         Dim oTTab As BelraVo()
         Dim oColumns As MITAREXReportColumns()
-        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim rDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTransType As New MITAREXTransType
         Dim oProps As New MITAREXRptProperties
         Dim lUsing As Short

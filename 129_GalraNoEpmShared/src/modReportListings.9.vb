@@ -42,7 +42,7 @@ Partial Public Module modReportListings
     Dim oTransSQL() As MITAREXTransTSType = Nothing
     Dim oTempTables() As BelraVo = Nothing
     Dim oReportColumns() As MITAREXReportColumns = Nothing
-    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim oTransType As New MITAREXTransType
     Dim oReportProperties As New MITAREXRptProperties
     Dim sReportFilterSQLType() As Byte = Nothing
@@ -175,7 +175,7 @@ ErrorHandler:
     Dim oTempTables() As BelraVo = Nothing
     Dim oReportColumns() As MITAREXReportColumns = Nothing
     Dim oReportFilterFields() As MITAREXRptFilterFields = Nothing
-    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim oTransType As New MITAREXTransType
     Dim oReportProperties As New MITAREXRptProperties
     Dim sReportFilterSQLType() As Byte = Nothing
@@ -249,7 +249,7 @@ ErrorHandler:
     Dim oTempTables() As BelraVo = Nothing
     Dim oReportColumns() As MITAREXReportColumns = Nothing
     Dim oReportFilterFields() As MITAREXRptFilterFields = Nothing
-    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim oTransType As New MITAREXTransType
     Dim oReportProperties As New MITAREXRptProperties
     Dim sReportFilterSQLType() As Byte = Nothing
@@ -324,7 +324,7 @@ ErrorHandler:
     Dim oTempTables() As BelraVo = Nothing
     Dim oReportColumns() As MITAREXReportColumns = Nothing
     Dim oReportFilterFields() As MITAREXRptFilterFields = Nothing
-    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim oTransType As New MITAREXTransType
     Dim oReportProperties As New MITAREXRptProperties
     Dim sReportFilterSQLType() As Byte = Nothing
@@ -385,7 +385,7 @@ ErrorHandler:
     Dim oTempTables() As BelraVo = Nothing
     Dim oReportColumns() As MITAREXReportColumns = Nothing
     Dim oReportFilterFields() As MITAREXRptFilterFields = Nothing
-    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim oTransType As New MITAREXTransType
     Dim oReportProperties As New MITAREXRptProperties
     Dim sReportFilterSQLType() As Byte = Nothing
@@ -448,7 +448,7 @@ ErrorHandler:
     Dim oTransSQL() As MITAREXTransTSType = Nothing
     Dim oTempTables() As BelraVo = Nothing
     Dim oReportColumns() As MITAREXReportColumns = Nothing
-    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+    Dim oProgressVB As SydeNia = New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
     Dim oTransType As New MITAREXTransType
     Dim oReportProperties As New MITAREXRptProperties
     Dim sReportFilterSQLType() As Byte = Nothing

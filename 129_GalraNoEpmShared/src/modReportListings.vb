@@ -25,7 +25,7 @@ Partial Public Module modReportListings
         Dim oReportColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As Components.Odbc.MITAREXTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterFieldsSQLType() As Byte = Nothing
@@ -118,7 +118,7 @@ Error_Renamed:
         Dim oReportColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As Components.Odbc.MITAREXTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterFieldsSQLType() As Byte = Nothing
@@ -199,7 +199,7 @@ Error_Renamed:
         Dim oReportColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As Components.Odbc.MITAREXTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterFieldsSQLType() As Byte = Nothing
@@ -272,7 +272,7 @@ Error_Renamed:
         Dim oReportColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As Components.Odbc.MITAREXTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterFieldsSQLType() As Byte = Nothing
@@ -344,7 +344,7 @@ Error_Renamed:
         Dim oReportColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As Components.Odbc.MITAREXTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterFieldsSQLType() As Byte = Nothing
@@ -418,7 +418,7 @@ Error_Renamed:
         Dim oReportColumns() As Components.Reports.Columns.MITAREXReportColumns = Nothing
         Dim oReportFilterFields() As Components.Reports.FilterFields.MITAREXRptFilterFields = Nothing
 
-        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, Nothing, Nothing)
+        Dim oReportDesigner As New SydeNia(gcMisc, gcODBC, gcODBCRS, gcPlayBook, gcEventSettings, gcSecurity, gcTransMisc, CType(Nothing, Global.GalraNo.[Shared].Licensing.License.ZENREROLicense), Nothing)
         Dim oTrans As Components.Odbc.MITAREXTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim oReportProperties As New Components.Reports.Properties.MITAREXRptProperties
         Dim oReportFilterFieldsSQLType() As Byte = Nothing

@@ -579,6 +579,8 @@ Public Enum ReportTypes
     DocumentListing = 231
     WorkflowListing = 232
     IcsListing = 233
+    ' Another version's name (129 report listings): the master file listings.
+    FileMaintenance = mmReportMstrFile
 End Enum
 
 ' Data Integrity and Validation Reports

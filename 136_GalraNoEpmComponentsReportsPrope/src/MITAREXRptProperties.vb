@@ -33,6 +33,24 @@ Public Enum ReportLevelOfDetail
     ngeRptDetailScheduler = 10007
     ngeRptDetailSchedulerPractice = 10008
     ngReportLevelTransaction = RptLineItemDetail    ' the transaction level (129: Payments)
+    ' Other names (129 report listings): the level that the same kind of listing sets by number, or
+    ' the level its name gives; the others have no source and take new values (only uniqueness matters).
+    Encounter = RptEncounterDetail
+    DetailLine = RptLineItemDetail
+    eLineItems = RptLineItemDetail
+    eAllRecords = RptAppointmentDetail
+    levPatient = Patient
+    Billing = 12904
+    General = 12905
+    Secondary = 12906
+    Header = 12907
+    OneToSeven = 12908
+    Transaction = ngReportLevelTransaction
+    levelDetail = 12910
+    pnMMRptTransactionMiscandOverrideLOD = 12911
+    pnMMRptPatientInsuranceLOD = 12912
+    pnMMRptPatientRecallLOD = 12913
+    rlParentRpt = 12914
 End Enum
 
 ''' <summary>

@@ -2001,4 +2001,25 @@ Public Enum PreferenceKeyID As Integer
     ngPrefRptShowNoSecurity = 10009
     ngpJobDetailGenerateTimeOfService = 10010
     SPFReportAnestheiaConcurrencyAuditProviderID = 10011
+    ' Other names (129 report listings) of the report's practice title, the preference each listing shows
+    ' in header 6 (the listings that give it by number read 1984); and the practice's country key.
+    PracticeName = mmReportPracticeTitleDefault
+    kSitePracticeName = mmReportPracticeTitleDefault
+    FACILITY_NAME = mmReportPracticeTitleDefault
+    Facility = mmReportPracticeTitleDefault
+    eNGIPracticeName = mmReportPracticeTitleDefault
+    PracticeNamePref = mmReportPracticeTitleDefault
+    LocalPracticeCodeIdentifier = mmReportPracticeTitleDefault
+    pnPracticeName = mmReportPracticeTitleDefault
+    Client_Name = mmReportPracticeTitleDefault
+    pkid1984 = mmReportPracticeTitleDefault
+    NGP_PRACTICE_NAME = mmReportPracticeTitleDefault
+    PRACINFO_ADDRESS1 = mmReportPracticeTitleDefault
+    ePrefAddr1 = mmReportPracticeTitleDefault
+    ReportPracticeName = mmReportPracticeTitleDefault
+    PracticeGroupName = mmReportPracticeTitleDefault
+    ePracticeId = mmReportPracticeTitleDefault
+    InstallationName = mmReportPracticeTitleDefault
+    ASSEMBLE_BILLING_SYSTEM_FOR_WORKSTATION = mmReportPracticeTitleDefault
+    Integration_Country = mmPracticeCountryKey
 End Enum
