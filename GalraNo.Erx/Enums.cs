@@ -84,3 +84,37 @@ namespace GalraNo.Erx.Enrollment
     /// <summary>The kind of a row in the message history.</summary>
     public enum enumEnrollmentType { None, Message, DoctorRegistration, Enrollment, EnrollmentPortal, ErxEpcs, MailOrder, RETAIL, RX, Enrollee }
 }
+
+namespace GalraNo.Erx.Data
+{
+    /// <summary>The contact numbers of a party of an eRx message.</summary>
+    [System.Serializable]
+    public class ContactNumberCollection : System.Collections.Generic.List<ContactNumber>
+    {
+    }
+}
+
+namespace GalraNo.Erx
+{
+    /// <summary>What a directory broadcast asks of a prescriber's entry.</summary>
+    public enum enumBroadcastActionCode
+    {
+        UpdateOrAddRequest = 0,
+        DeleteRequest,
+        ConfirmationOfReceipt
+    }
+}
+
+namespace GalraNo.Erx
+{
+    /// <summary>
+    /// The kinds of message the mail-order integrator is sent through the portal. No source gives their
+    /// numbers; only the names are used, so they take new ones.
+    /// </summary>
+    public enum enumNextMDMessageType
+    {
+        RXTransactions = 0,
+        MedicationData,
+        LanteToIntegratorMessage
+    }
+}

@@ -95,6 +95,9 @@ namespace GalraNo.Erx
             h.Password = Text(header, "Security/UsernameToken/Password");
             h.AuthenticateInd = h.LoginID.Length > 0;
             h.AppVersion.ApplicationVersion = Text(header, "ApplicationVersion");
+            h.TestMessageInd = Text(header, "TestMessage") == "1";
+            h.Sender.SecondaryIdentification = Text(header, "Security/Sender/SecondaryIdentification");
+            h.Receiver.SecondaryIdentification = Text(header, "Security/Receiver/SecondaryIdentification");
             return h;
         }
 
@@ -237,20 +240,35 @@ namespace GalraNo.Erx
             w.WriteElementString("MessageID", Namespace, h.MessageID);
             if (!string.IsNullOrEmpty(h.RelatesToMessageID)) w.WriteElementString("RelatesToMessageID", Namespace, h.RelatesToMessageID);
             w.WriteElementString("SentTime", Namespace, h.SentTime.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture));
-            if (h.AuthenticateInd || !string.IsNullOrEmpty(h.LoginID))
+            bool secondary = !string.IsNullOrEmpty(h.Sender.SecondaryIdentification) || !string.IsNullOrEmpty(h.Receiver.SecondaryIdentification);
+            if (h.AuthenticateInd || !string.IsNullOrEmpty(h.LoginID) || secondary)
             {
                 w.WriteStartElement("Security", Namespace);
-                w.WriteStartElement("UsernameToken", Namespace);
-                w.WriteElementString("Username", Namespace, h.LoginID);
-                w.WriteElementString("Password", Namespace, h.Password);
-                w.WriteEndElement();
+                if (h.AuthenticateInd || !string.IsNullOrEmpty(h.LoginID))
+                {
+                    w.WriteStartElement("UsernameToken", Namespace);
+                    w.WriteElementString("Username", Namespace, h.LoginID);
+                    w.WriteElementString("Password", Namespace, h.Password);
+                    w.WriteEndElement();
+                }
+                WriteSecondary(w, "Sender", h.Sender.SecondaryIdentification);
+                WriteSecondary(w, "Receiver", h.Receiver.SecondaryIdentification);
                 w.WriteEndElement();
             }
             if (!string.IsNullOrEmpty(h.AppVersion.ApplicationVersion)) w.WriteElementString("ApplicationVersion", Namespace, h.AppVersion.ApplicationVersion);
             if (!string.IsNullOrEmpty(h.PrescriberOrderNumber)) w.WriteElementString("PrescriberOrderNumber", Namespace, h.PrescriberOrderNumber);
+            if (h.TestMessageInd) w.WriteElementString("TestMessage", Namespace, "1");
             w.WriteEndElement();
             w.WriteStartElement("Body", Namespace);
             return w;
+        }
+
+        static void WriteSecondary(XmlWriter w, string name, string value)
+        {
+            if (string.IsNullOrEmpty(value)) return;
+            w.WriteStartElement(name, Namespace);
+            w.WriteElementString("SecondaryIdentification", Namespace, value);
+            w.WriteEndElement();
         }
 
         static void WriteMail(XmlWriter w, string name, string value, enumERxMailType type)
@@ -304,12 +322,24 @@ namespace GalraNo.Erx
 
         internal static void WriteMedication(XmlWriter w, string name, Medication m, enumMessageSchema schema)
         {
+            WriteMedicationContent(w, name, m, schema);
+            w.WriteEndElement();
+        }
+
+        /// <summary>A medication's element and content, left open for what a caller adds (the dispensing prescriber).</summary>
+        internal static void WriteMedicationContent(XmlWriter w, string name, Medication m, enumMessageSchema schema)
+        {
             w.WriteStartElement(name, Namespace);
             w.WriteElementString("DrugDescription", Namespace, m.DrugDescription);
-            if (!string.IsNullOrEmpty(m.DrugCoded.ProductCode))
+            if (!string.IsNullOrEmpty(m.DrugCoded.ProductCode) || !string.IsNullOrEmpty(m.DrugCoded.DrugDBCode))
             {
                 w.WriteStartElement("DrugCoded", Namespace);
-                w.WriteElementString("ProductCode", Namespace, m.DrugCoded.ProductCode);
+                if (!string.IsNullOrEmpty(m.DrugCoded.ProductCode)) w.WriteElementString("ProductCode", Namespace, m.DrugCoded.ProductCode);
+                if (!string.IsNullOrEmpty(m.DrugCoded.DrugDBCode))
+                {
+                    w.WriteElementString("DrugDBCode", Namespace, m.DrugCoded.DrugDBCode);
+                    w.WriteElementString("DrugDBCodeQualifier", Namespace, m.DrugCoded.DrugDBCodeQualifier ?? string.Empty);
+                }
                 w.WriteEndElement();
             }
             w.WriteStartElement("Quantity", Namespace);
@@ -326,7 +356,6 @@ namespace GalraNo.Erx
             w.WriteElementString("Substitutions", Namespace, m.SubstitutionAllowed ? "0" : "1");
             WriteDate(w, "WrittenDate", m.WrittenDate, schema);
             WriteDate(w, "LastFillDate", m.LastFillDate, schema);
-            w.WriteEndElement();
         }
     }
 }

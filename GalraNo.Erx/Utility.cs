@@ -14,6 +14,12 @@ namespace GalraNo.Erx
 {
     public static class Utility
     {
+        /// <summary>
+        /// The message type GUID the mail-order integrator's messages are handled under. No source gives
+        /// this constant; it is the GUID every portal message handler is registered under.
+        /// </summary>
+        public const string LANTETO_MESSAGE_TYPE_ID = "A008110D-5C45-4753-A286-0C88DAD7526A";
+
         /// <summary>The schema new retail prescriptions are written in (10.6).</summary>
         public const enumMessageSchema CURRENT_SCHEMA_RETAIL_ROUTING = enumMessageSchema.Version10_6;
 
@@ -209,6 +215,20 @@ namespace GalraNo.Erx
                 new SmartParam("p8", medicationID), new SmartParam("p9", enterpriseID), new SmartParam("p10", practiceID),
                 new SmartParam("p11", prescriberID), new SmartParam("p12", freeStandingErrorInd ? "Y" : "N"), new SmartParam("p13", userID),
                 new SmartParam("p14", DateTime.Now)) > 0;
+        }
+
+        /// <summary>
+        /// Keeps one message of a patient's medication history (part index of count) as it was received
+        /// (table erx_med_history), with who sent it and the request it answers.
+        /// </summary>
+        public static bool AddMedHistory(string personID, int index, int count, string message, DateTime receivedDate, enumEnrollmentType type,
+            string from, string relatesToMessageID, ClientDatabaseConnection db)
+        {
+            return db.ExecuteNonQuery("INSERT INTO erx_med_history (person_id, part_index, part_count, message, received_date, enrollment_type, sent_from, relates_to_message_id) " +
+                "VALUES (p1, p2, p3, p4, p5, p6, p7, p8)",
+                new SmartParam("p1", personID ?? string.Empty), new SmartParam("p2", index), new SmartParam("p3", count), new SmartParam("p4", message ?? string.Empty),
+                new SmartParam("p5", receivedDate), new SmartParam("p6", type.ToString()), new SmartParam("p7", from ?? string.Empty),
+                new SmartParam("p8", relatesToMessageID ?? string.Empty)) > 0;
         }
 
         /// <summary>Records the answer to a message on its history row.</summary>

@@ -158,11 +158,27 @@ namespace GalraNo.GaldaRel.Attributes
     /// Registers a message processor for a message type: type code, type GUID, name, description, and
     /// whether the file attachment's name is ignored, the N-tier queue is used, and its priority.
     /// </summary>
-    [AttributeUsage(AttributeTargets.Class, AllowMultiple = false)]
+    [AttributeUsage(AttributeTargets.Class, AllowMultiple = true)]
     public class MessageProcessorClassAttribute : Attribute
     {
+        /// <summary>For the named form: Code, Guid, Description, Comment, DisplayInViewer, DisplayInInterface, MessagePriority.</summary>
+        public MessageProcessorClassAttribute()
+        {
+            Priority = MessagePriority.Normal;
+        }
+
+        /// <summary>The named-argument form (Code, MagicGuid, Summary, Description).</summary>
+        public MessageProcessorClassAttribute(string Code, string MagicGuid, string Summary, string Description)
+            : this(Code, MagicGuid, Summary, Description, false, false, MessagePriority.Normal)
+        { }
+
         public MessageProcessorClassAttribute(string messageTypeId, string typeGuid, string name, string description, bool ingoreFileNameField)
             : this(messageTypeId, typeGuid, name, description, ingoreFileNameField, false, MessagePriority.Normal)
+        { }
+
+        public MessageProcessorClassAttribute(string messageTypeId, string typeGuid, string name, string description, bool ingoreFileNameField,
+            bool useNTierModel)
+            : this(messageTypeId, typeGuid, name, description, ingoreFileNameField, useNTierModel, MessagePriority.Normal)
         { }
 
         public MessageProcessorClassAttribute(string messageTypeId, string typeGuid, string name, string description, bool ingoreFileNameField,
@@ -181,27 +197,71 @@ namespace GalraNo.GaldaRel.Attributes
 
         public string TypeGuid { get; private set; }
 
-        public string Name { get; private set; }
+        private string m_Name;
 
-        public string Description { get; private set; }
+        /// <summary>The message type's name; in the named form (which gives none) its Description.</summary>
+        public string Name
+        {
+            get { return m_Name ?? Description; }
+            private set { m_Name = value; }
+        }
+
+        public string Description { get; set; }
 
         public bool IngoreFileNameField { get; private set; }
 
         public bool UseNTierModel { get; private set; }
 
         public MessagePriority Priority { get; private set; }
+
+        /// <summary>The message type code (named form).</summary>
+        public string Code
+        {
+            get { return MessageTypeId; }
+            set { MessageTypeId = value; }
+        }
+
+        /// <summary>The message type GUID (named form).</summary>
+        public string Guid
+        {
+            get { return TypeGuid; }
+            set { TypeGuid = value; }
+        }
+
+        /// <summary>The message type's longer description (named form); the name is the Description.</summary>
+        public string Comment { get; set; }
+
+        public bool DisplayInViewer { get; set; }
+
+        public bool DisplayInInterface { get; set; }
+
+        public MessagePriority MessagePriority
+        {
+            get { return Priority; }
+            set { Priority = value; }
+        }
     }
 
     /// <summary>The product a message processor belongs to.</summary>
-    [AttributeUsage(AttributeTargets.Class, AllowMultiple = false)]
+    [AttributeUsage(AttributeTargets.Class, AllowMultiple = true)]
     public class MessageProcessorClassCategoryAttribute : Attribute
     {
+        /// <summary>For the named form (ProductCategory).</summary>
+        public MessageProcessorClassCategoryAttribute()
+        { }
+
         public MessageProcessorClassCategoryAttribute(MessageProcessorProductCategory category)
         {
             Category = category;
         }
 
         public MessageProcessorProductCategory Category { get; private set; }
+
+        public MessageProcessorProductCategory ProductCategory
+        {
+            get { return Category; }
+            set { Category = value; }
+        }
     }
 
     /// <summary>The class that handles a message type from a client version on.</summary>

@@ -154,31 +154,6 @@ namespace GalraNo.GaldaRel.Contracts
         ServerMessageQueue
     }
 
-    /// <summary>Product a message processor belongs to.</summary>
-    public enum MessageProcessorProductCategory
-    {
-        Default = 0,
-        Base,
-        CORE,
-        Core,
-        GaldaRel,
-        GALDAREL,
-        GaldaRelPlus,
-        NextMD,
-        PatientPortal,
-        Messages,
-        General,
-        GalraNo,
-        GalraNoServices,
-        GalraNoWasBackboneProduct,
-        CollateCommunications,
-        CommServer,
-        Erx,
-        eRx,
-        ePTAccess,
-        MDMDIServer,
-        MailOrderIntegrator
-    }
 
     /// <summary>Kind of a report parameter of the configuration screens.</summary>
     public enum enumParamDataTypes
@@ -208,6 +183,32 @@ namespace GalraNo.GaldaRel.Attributes
         ServerProcessor,
         Foothold,
         Configuration
+    }
+
+    /// <summary>Product a message processor belongs to.</summary>
+    public enum MessageProcessorProductCategory
+    {
+        Default = 0,
+        Base,
+        CORE,
+        Core,
+        GaldaRel,
+        GALDAREL,
+        GaldaRelPlus,
+        NextMD,
+        PatientPortal,
+        Messages,
+        General,
+        GalraNo,
+        GalraNoServices,
+        GalraNoWasBackboneProduct,
+        CollateCommunications,
+        CommServer,
+        Erx,
+        eRx,
+        ePTAccess,
+        MDMDIServer,
+        MailOrderIntegrator
     }
 
     /// <summary>Priority of a message type; a queue processor may be limited to one priority.</summary>

@@ -204,6 +204,65 @@ namespace GalraNo.NextMD.Core
             return root + Path.DirectorySeparatorChar;
         }
 
+        /// <summary>The path (NormalizePath) under the name the handlers give it.</summary>
+        public static string NormalizeFilePath(string path)
+        {
+            return NormalizePath(path);
+        }
+
+        /// <summary>A file's content, compressed.</summary>
+        public static byte[] CompressFileToByteArray(string fileName)
+        {
+            return CompressByteArray(File.ReadAllBytes(fileName));
+        }
+
+        /// <summary>The text as Base64 of its UTF-8 bytes.</summary>
+        public static string Base64Encode(string value)
+        {
+            return Convert.ToBase64String(Encoding.UTF8.GetBytes(value ?? string.Empty));
+        }
+
+        /// <summary>The UTF-8 text that Base64 encodes.</summary>
+        public static string Base64Decode(string value)
+        {
+            return Encoding.UTF8.GetString(Convert.FromBase64String(value ?? string.Empty));
+        }
+
+        /// <summary>The text with each run of white space made one space, trimmed.</summary>
+        public static string RemoveDuplicateWhiteSpace(string value)
+        {
+            return System.Text.RegularExpressions.Regex.Replace(value ?? string.Empty, @"\s+", " ").Trim();
+        }
+
+        /// <summary>A number from 0 to count - 1 that a GUID always maps to, so that work can be spread over count instances.</summary>
+        public static int GetGuidNumber(string guid, int count)
+        {
+            if (count <= 1)
+                return 0;
+            Guid g;
+            byte[] bytes = Guid.TryParse((guid ?? string.Empty).Trim(), out g) ? g.ToByteArray() : Encoding.UTF8.GetBytes(guid ?? string.Empty);
+            long sum = 0;
+            foreach (byte b in bytes)
+                sum += b;
+            return (int)(sum % count);
+        }
+
+        /// <summary>The XML text transformed by the XSLT text, as text.</summary>
+        public static string XslTransformInMemory(string xslContent, string xmlContent)
+        {
+            System.Xml.Xsl.XslCompiledTransform xslt = new System.Xml.Xsl.XslCompiledTransform();
+            using (StringReader sr = new StringReader(xslContent))
+            using (System.Xml.XmlReader xr = System.Xml.XmlReader.Create(sr))
+                xslt.Load(xr);
+            using (StringReader sr = new StringReader(xmlContent))
+            using (System.Xml.XmlReader xr = System.Xml.XmlReader.Create(sr))
+            using (StringWriter sw = new StringWriter())
+            {
+                xslt.Transform(xr, null, sw);
+                return sw.ToString();
+            }
+        }
+
         public static byte[] CompressByteArray(byte[] data)
         {
             using (MemoryStream ms = new MemoryStream())

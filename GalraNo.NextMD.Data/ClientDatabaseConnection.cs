@@ -52,6 +52,12 @@ namespace GalraNo.NextMD.Data
         {
         }
 
+        /// <summary>A connection of its own to the database another connection is open on (for a worker task).</summary>
+        public ClientDatabaseConnection(ClientDatabaseConnection other)
+            : this(new OdbcDataSource(other.DataSourceName, other.NGUserName, other.NGPassword), other.IsNextMDServerDB, other.LogTargetName)
+        {
+        }
+
         /// <summary>The data source a configuration provider's entry names (ConnectionInformation).</summary>
         public ClientDatabaseConnection(OdbcDataSourceEntry entry)
             : this(entry as OdbcDataSource ?? new OdbcDataSource(entry.Dsn, entry.Uid, entry.Password), entry.IsPortalServerDB, string.Empty)
@@ -83,6 +89,15 @@ namespace GalraNo.NextMD.Data
             m_IsServerDB = isServerDB;
             m_LogTargetName = enableLogging ? instance.Name : string.Empty;
             IsProductionDB = dsn.IsProductionDatabase;
+        }
+
+        /// <summary>The first column of the first row a query gives; null where it gives none.</summary>
+        public object GetScalar(string sql, params SmartParam[] parms)
+        {
+            using (System.Data.IDataReader reader = Query(sql, System.Data.CommandBehavior.Default, parms))
+            {
+                return reader.Read() && !reader.IsDBNull(0) ? reader.GetValue(0) : null;
+            }
         }
 
         /// <summary>True where the data source is marked as the site's production database.</summary>

@@ -30,3 +30,47 @@ namespace GalraNo.GaldaRel.Data
         { }
     }
 }
+
+namespace GalraNo.NextMD.Data
+{
+    /// <summary>A parameter holding a new row id (an upper-case GUID).</summary>
+    public class SmartParamNewId : SmartParam
+    {
+        public SmartParamNewId(string name)
+            : base(name, Guid.NewGuid().ToString().ToUpper())
+        { }
+    }
+
+    /// <summary>A parameter holding the current local time.</summary>
+    public class SmartParamDateTimeLocalNow : SmartParam
+    {
+        public SmartParamDateTimeLocalNow(string name)
+            : base(name, DateTime.Now)
+        { }
+    }
+
+    /// <summary>The GUID id parameter under the NextMD name.</summary>
+    public class SmartParamNextMDGuid : GalraNo.GaldaRel.Data.SmartParamGaldaRelGuid
+    {
+        public SmartParamNextMDGuid(string name, string value, DatabaseClient cdb)
+            : base(name, value, cdb)
+        { }
+    }
+}
+
+namespace GalraNo.NextMD.Data
+{
+    /// <summary>An output parameter's value read as text or number (empty or 0 for a database null).</summary>
+    public static class SmartParamValueExtensions
+    {
+        public static string GetString(this object value)
+        {
+            return value == null || value is DBNull ? string.Empty : Convert.ToString(value);
+        }
+
+        public static int GetInt32(this object value)
+        {
+            return value == null || value is DBNull ? 0 : Convert.ToInt32(value);
+        }
+    }
+}

@@ -157,6 +157,27 @@ namespace GalraNo.GaldaRel.Managers
             return requests.Count;
         }
 
+        /// <summary>Stores a guideline request sent from the other side (insert, or update where its id is there).</summary>
+        public void SaveGuidelineRequest(GuidelineRequest request)
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+            {
+                SmartParam[] parms = new SmartParam[]
+                {
+                    new SmartParam("@request_id", request.RequestId), new SmartParam("@appt_id", request.AppointmentId),
+                    new SmartParam("@nx_practice_id", request.NxPracticeId), new SmartParam("@resource_id", request.ResourceId),
+                    new SmartParam("@appt_date", request.AppointmentDate), new SmartParam("@status", (int)request.Status),
+                    new SmartParam("@ccd_xml", request.CcdXml), new SmartParam("@create_timestamp", DateTime.Now)
+                };
+                if (cdb.ExecuteScalar("SELECT COUNT(*) FROM guideline_requests WHERE request_id = @request_id", new SmartParam("@request_id", request.RequestId)) > 0)
+                    cdb.ExecuteNonQuery("UPDATE guideline_requests SET appt_id = @appt_id, nx_practice_id = @nx_practice_id, resource_id = @resource_id, appt_date = @appt_date, " +
+                        "status = @status, ccd_xml = @ccd_xml, modify_timestamp = @create_timestamp WHERE request_id = @request_id", parms);
+                else
+                    cdb.ExecuteNonQuery("INSERT INTO guideline_requests (request_id, appt_id, nx_practice_id, resource_id, appt_date, status, ccd_xml, create_timestamp) " +
+                        "VALUES (@request_id, @appt_id, @nx_practice_id, @resource_id, @appt_date, @status, @ccd_xml, @create_timestamp)", parms);
+            }
+        }
+
         public GuidelineRequest[] GetGuidelineRequests(int maxRecords, GuidelineRequestStatus status)
         {
             List<GuidelineRequest> requests = new List<GuidelineRequest>();

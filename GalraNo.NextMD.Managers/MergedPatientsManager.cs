@@ -73,5 +73,13 @@ namespace GalraNo.GaldaRel.Managers
                 return w.ToString();
             }
         }
+
+        /// <summary>Moves the dropped person's portal accounts to the kept person.</summary>
+        public void ProcesPersonMerge(MergedPatient merge)
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+                cdb.ExecuteNonQuery("UPDATE nx_account SET person_id = @keep_person_id WHERE person_id = @drop_person_id",
+                    new SmartParam("@keep_person_id", merge.KeepPersonId), new SmartParam("@drop_person_id", merge.DropPersonId));
+        }
     }
 }

@@ -391,6 +391,13 @@ namespace GalraNo.GaldaRel.Managers
             return result.ToArray();
         }
 
+        /// <summary>Tells the practice of the cancelled appointment: queues it back as an APT_CANCEL message.</summary>
+        public void CreateCancelledApptNotification(EPMAppointment appointment)
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+                GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, appointment, "APT_CANCEL", appointment.NxPracticeId, null);
+        }
+
         public EPMAppointment GetAppointmentById(string appointmentId, string nxPracticeId)
         {
             return FetchAppointments("WHERE a.row_id = @row_id AND a.nx_practice_id = @nx_practice_id",

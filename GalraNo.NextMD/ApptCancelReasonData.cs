@@ -20,6 +20,17 @@ namespace GalraNo.GaldaRel.Data
                     new SmartParam("@changed_since", changedSince)).ToArray();
         }
 
+        /// <summary>The text (name) of a cancel reason; empty where there is none.</summary>
+        public string GetSingleReasonText(string reasonId)
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+            using (System.Data.IDataReader reader = cdb.Query("SELECT name FROM nx_appt_cancel_reason WHERE row_id = @row_id", System.Data.CommandBehavior.Default,
+                new SmartParam("@row_id", reasonId ?? string.Empty)))
+            {
+                return reader.Read() && !reader.IsDBNull(0) ? Convert.ToString(reader.GetValue(0)) : string.Empty;
+            }
+        }
+
         /// <summary>Keeps a reason a site sent (insert or update by its id).</summary>
         public void Save(ApptCancelReason reason)
         {

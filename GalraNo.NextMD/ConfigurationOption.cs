@@ -116,10 +116,15 @@ namespace GalraNo.NextMD
 
     /// <summary>The stored options of an application instance, or its one option of a key.</summary>
     [Serializable]
-    public class ConfigurationOptionCollection : NGWebArrayList<ConfigurationOption>
+    public class ConfigurationOptionCollection : NGWebArrayList<ConfigurationOption>, IDisposable
     {
         public ConfigurationOptionCollection()
         { }
+
+        public void Dispose()
+        {
+            Clear();
+        }
 
         /// <summary>Every stored option.</summary>
         public ConfigurationOptionCollection(ClientDatabaseConnection cdb)

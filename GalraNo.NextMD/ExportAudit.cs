@@ -15,7 +15,9 @@ namespace GalraNo.GaldaRel.Contracts
             Pending = 0,
             InProgress,
             Complete,
-            Failed
+            Failed,
+            /// <summary>Complete under the name the medication export's loader gives it.</summary>
+            Completed = Complete
         }
 
         /// <summary>What an audit row stands for. No source gives values: only uniqueness matters.</summary>

@@ -150,5 +150,66 @@ namespace GalraNo.GaldaRel.Data
                 error = UtilityFunctions.RecursiveExceptionMessage(ex);
             }
         }
+
+        /// <summary>The exported medications of the practices as items; failed is set (and message given) where one practice failed.</summary>
+        public string FetchExportedMedsFromServer(string[] nxPracticeIds, ref bool failed, ref string message)
+        {
+            System.Text.StringBuilder sb = new System.Text.StringBuilder();
+            using (ClientDatabaseConnection cdb = Connect())
+            {
+                foreach (string practiceId in nxPracticeIds ?? new string[0])
+                {
+                    try
+                    {
+                        using (System.Data.IDataReader reader = cdb.Query("SELECT nx_practice_id, person_id, medication_id FROM nx_export_audit WHERE nx_practice_id = @nx_practice_id",
+                            System.Data.CommandBehavior.Default, new SmartParam("@nx_practice_id", practiceId)))
+                        {
+                            while (reader.Read())
+                                sb.AppendFormat("<{0},{1},{2}>", reader.GetValue(0), reader.GetValue(1), reader.GetValue(2));
+                        }
+                    }
+                    catch (Exception ex)
+                    {
+                        failed = true;
+                        message = ex.Message;
+                    }
+                }
+            }
+            return sb.ToString();
+        }
+
+        /// <summary>Records the items as exported in the status given; failed is set (and message given) where one failed.</summary>
+        public void AddAuditMedsRecords(GalraNo.GaldaRel.Contracts.ExportAuditKeyValues[] items, GalraNo.GaldaRel.Contracts.ExportAudit.ExportStatus status,
+            ref bool failed, ref string message)
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+            {
+                foreach (GalraNo.GaldaRel.Contracts.ExportAuditKeyValues item in items)
+                {
+                    try
+                    {
+                        cdb.ExecuteNonQuery("INSERT INTO nx_export_audit (nx_practice_id, person_id, medication_id, export_status, create_timestamp) " +
+                            "VALUES (@nx_practice_id, @person_id, @medication_id, @export_status, @create_timestamp)",
+                            new SmartParam("@nx_practice_id", item.NxPracticeId), new SmartParam("@person_id", item.PersonId),
+                            new SmartParam("@medication_id", item.MedicationId), new SmartParam("@export_status", (int)status),
+                            new SmartParam("@create_timestamp", DateTime.Now));
+                    }
+                    catch (Exception ex)
+                    {
+                        failed = true;
+                        message = ex.Message;
+                    }
+                }
+            }
+        }
+
+        /// <summary>Marks the first load of the medications done (configuration option initial_med_load_complete).</summary>
+        public void MarkInitialMedLoadComplete()
+        {
+            using (ClientDatabaseConnection cdb = Connect())
+            {
+                cdb.ExecuteNonQuery("UPDATE configuration_options SET option_value = 'Y' WHERE key_name = 'initial_med_load_complete'");
+            }
+        }
     }
 }

@@ -25,6 +25,9 @@ namespace GalraNo.GaldaRel.Messages
 
         public string LastErrorMessage { get; private set; }
 
+        /// <summary>Where set, the patient GUID every message of the batch is routed by (the mail handler puts the practice there).</summary>
+        public string NXPatientGUID { get; set; }
+
         /// <summary>Saves every message of the batch; false (and the first fault) where one could not be saved.</summary>
         public bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
@@ -32,6 +35,8 @@ namespace GalraNo.GaldaRel.Messages
             LastErrorMessage = string.Empty;
             foreach (GaldaRelExportMessage message in Messages)
             {
+                if (NXPatientGUID != null)
+                    message.NXPatientGUID = NXPatientGUID;
                 if (!message.Save(cdb, currentUser))
                 {
                     if (result)

@@ -23,6 +23,17 @@ namespace GalraNo.GaldaRel.Communications
 
         public DateTime? SentWhen { get; set; }
 
+        public GaldaRelCommAttachmentType AttachmentType { get; set; }
+
+        public string AttachmentId { get; set; }
+
+        public string AttachmentName { get; set; }
+
+        /// <summary>The provider and location of a questionnaire attachment.</summary>
+        public string ProviderId { get; set; }
+
+        public string LocationId { get; set; }
+
         /// <summary>Marks the attachment sent with its mail.</summary>
         public void Send(ClientDatabaseConnection cdb, GaldaRelCommunication communication)
         {

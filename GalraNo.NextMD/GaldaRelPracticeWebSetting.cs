@@ -18,5 +18,9 @@ namespace GalraNo.GaldaRel.Practice
         public string PracticeId { get; set; }
 
         public bool Enabled { get; set; }
+
+        /// <summary>The setting's description (read as its Name) under the name the account settings handler gives it.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public string Description { get { return Name; } set { Name = value; } }
     }
 }

@@ -33,6 +33,13 @@ namespace GalraNo.GaldaRel.Statements
         /// <summary>The portal person (PIN) of the statement's patient, set while it is handled.</summary>
         public string PinGUID { get; set; }
 
+        public string PatientName { get; set; }
+
+        public string AmountDue { get; set; }
+
+        /// <summary>The statement file (XML) sent to the portal.</summary>
+        public string StatementFile { get; set; }
+
         public bool Delete(ClientDatabaseConnection cdb)
         {
             cdb.ExecuteNonQuery("DELETE FROM portal_statement WHERE row_id = @row_id", new SmartParam("@row_id", Id));

@@ -35,6 +35,32 @@ namespace GalraNo.GaldaRel.Templates
 
         public DateTime NextRecurrenceDate { get; set; }
 
+        /// <summary>The portal practice (NxPracticeId) and patient (PersonId) under the names the policy handlers give them.</summary>
+        [XmlIgnore]
+        public string NXPracticeID { get { return NxPracticeId; } set { NxPracticeId = value; } }
+
+        [XmlIgnore]
+        public string NXPatientID { get { return PersonId; } set { PersonId = value; } }
+
+        public string EMRPersonID { get; set; }
+
+        public string EMRPracticeId { get; set; }
+
+        public GalraNo.GaldaRel.Practice.GaldaRelTemplateState CurrentState { get; set; }
+
+        public bool DontSentEmailNotification { get; set; }
+
+        public DateTime DateAssigned { get; set; }
+
+        /// <summary>
+        /// Not stored: the files give no table or columns for a patient's assigned template sets (state,
+        /// dates, EMR person), only template_assignment's recurrences. Save answers false with this reason.
+        /// </summary>
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            throw new NotSupportedException("A template assignment is not stored: no source gives the table of patients' assigned template sets.");
+        }
+
         /// <summary>
         /// Sends the set to the patient (an export message carrying the assignment and the set's name) and
         /// moves the next recurrence on by the assignment's days; an exception where the message could not be saved.

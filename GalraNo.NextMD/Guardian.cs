@@ -9,7 +9,11 @@ namespace GalraNo.GaldaRel.Guardian
     public enum NGWebEmailFormat
     {
         PlainText = 0,
-        Html = 1
+        Html = 1,
+        // The formats the message handlers (138) name: no source gives their numbers, only uniqueness
+        // matters, so they take the next ones.
+        Text = 2,
+        Unspecified = 3
     }
 
     /// <summary>A person known to the portal (table nx_person): a patient, guardian or user.</summary>
@@ -46,6 +50,15 @@ namespace GalraNo.GaldaRel.Guardian
         /// <summary>The person's e-mail addresses, where the caller filled them.</summary>
         [System.Xml.Serialization.XmlIgnore]
         public NGWebEmailAddressCollection EmailAddresses { get; set; }
+
+        /// <summary>The person's date of birth, where known.</summary>
+        public DateTime? DateOfBirth { get; set; }
+
+        /// <summary>"Last, First M".</summary>
+        public string FullNameLastNameFirst
+        {
+            get { return (LastName + ", " + FirstName + (string.IsNullOrEmpty(MiddleInitial) ? "" : " " + MiddleInitial)).Trim(); }
+        }
 
         public string FullName
         {
@@ -112,6 +125,14 @@ namespace GalraNo.GaldaRel.Guardian
         public NGWebPersonCollection(ClientDatabaseConnection cdb, NGWebAccount account, bool loadChildren)
             : this(cdb, account.PersonID, loadChildren)
         { }
+
+        /// <summary>The persons a mail's account recipients are.</summary>
+        public NGWebPersonCollection(ClientDatabaseConnection cdb, GalraNo.GaldaRel.Communications.DeliveryList recipients, bool loadChildren)
+        {
+            foreach (GalraNo.GaldaRel.Communications.DeliveryAddress a in recipients)
+                if (a.AddressType == GalraNo.GaldaRel.Communications.DeliveryAddressType.Account)
+                    AddRange(new NGWebPersonCollection(cdb, a.AddressId, loadChildren));
+        }
     }
 
     /// <summary>An e-mail address of a person (table nx_email_address), in the format the person reads.</summary>
@@ -128,7 +149,31 @@ namespace GalraNo.GaldaRel.Guardian
             : base(reader)
         { }
 
+        /// <summary>An address of a person, in plain text, used for contacting where asked.</summary>
+        public NGWebEmailAddress(NGWebPerson person, string emailAddress, string name, bool useWhenContacting)
+            : this(person, emailAddress, name, useWhenContacting, NGWebEmailFormat.PlainText, string.Empty)
+        { }
+
+        /// <summary>An address of a person in a format; description is kept as its name.</summary>
+        public NGWebEmailAddress(NGWebPerson person, string emailAddress, string name, bool useWhenContacting, NGWebEmailFormat format, string description)
+            : this()
+        {
+            PersonId = person == null ? string.Empty : person.Id;
+            EmailAddress = emailAddress ?? string.Empty;
+            Name = string.IsNullOrEmpty(name) ? description : name;
+            UseWhenContacting = useWhenContacting;
+            EmailFormat = format;
+        }
+
         public string PersonId { get; set; }
+
+        /// <summary>The person (PersonId) under its other name.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public string PersonID
+        {
+            get { return PersonId; }
+            set { PersonId = value; }
+        }
 
         public string EmailAddress { get; set; }
 
@@ -191,10 +236,27 @@ namespace GalraNo.GaldaRel.Guardian
 
         public string PersonID { get; set; }
 
+        public bool IsLocked { get; set; }
+
+        public DateTime? LastLoginAttemptTimestamp { get; set; }
+
         /// <summary>Clears the account's lock.</summary>
         public void UnlockAccount(ClientDatabaseConnection cdb)
         {
             cdb.ExecuteNonQuery("UPDATE nx_account SET locked_ind = 'N', lock_timestamp = NULL WHERE row_id = @row_id", new SmartParam("@row_id", Id));
+        }
+
+        /// <summary>Clears the account's lock (the handlers pass false for byPractice; the flag is not kept).</summary>
+        public void UnlockAccount(ClientDatabaseConnection cdb, bool byPractice)
+        {
+            UnlockAccount(cdb);
+        }
+
+        /// <summary>Locks the account (the handlers pass false for byPractice; the flag is not kept).</summary>
+        public void LockAccount(ClientDatabaseConnection cdb, bool byPractice)
+        {
+            cdb.ExecuteNonQuery("UPDATE nx_account SET locked_ind = 'Y', lock_timestamp = @lock_timestamp WHERE row_id = @row_id",
+                new SmartParam("@lock_timestamp", DateTime.Now), new SmartParam("@row_id", Id));
         }
 
         protected override bool SetValue(int index, ref IDataReader reader)
@@ -218,6 +280,12 @@ namespace GalraNo.GaldaRel.Guardian
         public NGWebAccountCollection()
         { }
 
+        /// <summary>The accounts whose person has that e-mail address.</summary>
+        public NGWebAccountCollection(ClientDatabaseConnection cdb, System.Net.Mail.MailAddress emailAddress)
+            : base(cdb, SQL_BASE + "person_id IN (SELECT person_id FROM nx_email_address WHERE UPPER(email_address) = UPPER(@email_address))",
+                new SmartParam("@email_address", emailAddress.Address))
+        { }
+
         public NGWebAccountCollection(ClientDatabaseConnection cdb, string userName)
             : base(cdb, SQL_BASE + "UPPER(user_name) = UPPER(@user_name)", new SmartParam("@user_name", userName.Trim()))
         { }
@@ -228,6 +296,11 @@ namespace GalraNo.GaldaRel.Guardian
 
         public NGWebAccountCollection(ClientDatabaseConnection cdb, NGWebPerson person)
             : base(cdb, SQL_BASE + "person_id = @person_id", new SmartParam("@person_id", person.Id))
+        { }
+
+        /// <summary>The accounts of a person, deleted ones too where asked.</summary>
+        public NGWebAccountCollection(ClientDatabaseConnection cdb, NGWebPerson person, bool includeDeleted)
+            : base(cdb, (includeDeleted ? "SELECT * FROM nx_account WHERE " : SQL_BASE) + "person_id = @person_id", new SmartParam("@person_id", person.Id))
         { }
 
         /// <summary>The accounts locked (or not) for at least the minutes given.</summary>

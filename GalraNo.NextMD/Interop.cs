@@ -20,6 +20,16 @@ namespace GalraNo.GaldaRel.Interop
             return new NGCEPMAppointmentTaskProxy(CreateObject(EPMNextMDTaskProgId));
         }
 
+        // The EHR's document controls. No source gives their ProgId; it is named after the component.
+        private const string NGEMRControlsProgId = "NGEMRControls.NGEMRControls";
+
+        /// <summary>The EHR's document controls, which export a chart document.</summary>
+        /// <param name="executableFolder">The folder of the calling program, where the component is installed.</param>
+        public static INGEMRControls CreateNGEMRControls(string executableFolder)
+        {
+            return new NGEMRControlsProxy(CreateObject(NGEMRControlsProgId));
+        }
+
         private static object CreateObject(string progId)
         {
             Type type = null;
@@ -123,3 +133,40 @@ namespace GalraNo.GaldaRel.Interop
 // GalraNo.GaldaRel.Interop (above) and GalraNo.GaldaRel.Guardian (Patients.cs).
 namespace GalraNo.NextMD.Interop { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Guardian { internal static class NamespaceMarker { } }
+
+namespace GalraNo.GaldaRel.Interop
+{
+
+    /// <summary>The EHR's document controls: a chart document's content.</summary>
+    public interface INGEMRControls : IDisposable
+    {
+        System.IO.MemoryStream ExportDocument(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, string documentId);
+    }
+
+    /// <summary>Late-bound access to the document controls component; disposing it releases the component.</summary>
+    public class NGEMRControlsProxy : INGEMRControls
+    {
+        private object m_Component;
+
+        public NGEMRControlsProxy(object component)
+        {
+            m_Component = component;
+        }
+
+        /// <summary>The document's content, as the component exports it (bytes) for the database's DSN.</summary>
+        public System.IO.MemoryStream ExportDocument(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, string documentId)
+        {
+            object data = m_Component.GetType().InvokeMember("ExportDocument", BindingFlags.InvokeMethod, null, m_Component,
+                new object[] { cdb.DataSourceName, cdb.NGUserName, cdb.NGPassword, documentId });
+            byte[] bytes = data as byte[];
+            return bytes == null ? null : new System.IO.MemoryStream(bytes);
+        }
+
+        public void Dispose()
+        {
+            if (m_Component != null && Marshal.IsComObject(m_Component))
+                Marshal.ReleaseComObject(m_Component);
+            m_Component = null;
+        }
+    }
+}

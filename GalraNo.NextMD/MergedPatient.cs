@@ -19,6 +19,10 @@ namespace GalraNo.GaldaRel.Contracts
 
         public string NXPracticeId { get; set; }
 
+        /// <summary>The portal practice under the name the merge handler gives it.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public string NxPracticeId { get { return NXPracticeId; } set { NXPracticeId = value; } }
+
         public DateTime MergeDate { get; set; }
     }
 }

@@ -40,6 +40,17 @@ namespace GalraNo.GaldaRel.Contracts
 
         public string FileName { get; set; }
 
+        /// <summary>The file name (FileName) under its other name.</summary>
+        [XmlIgnore]
+        public string Name
+        {
+            get { return FileName; }
+            set { FileName = value; }
+        }
+
+        /// <summary>The folder the file is kept under.</summary>
+        public GalraNo.GaldaRel.Messages.VirtualDirectories Folder { get; set; }
+
         public bool IsCompressed { get; set; }
 
         public byte[] FileBuffer { get; set; }
@@ -143,6 +154,11 @@ namespace GalraNo.GaldaRel.Engines
             m_MessageTypes = messageTypes ?? new string[0];
         }
 
+        /// <summary>A queue without an attempt limit, of every message type.</summary>
+        public MessageQueueEngine(ISession session, IConfigurationProvider configProvider, ISessionProvider sessionProvider, MessagesQueues queue)
+            : this(session, configProvider, sessionProvider, queue, 0)
+        { }
+
         /// <summary>The portal server's queue of messages waiting for the sites, without an attempt limit.</summary>
         public MessageQueueEngine(ISession session, IConfigurationProvider configProvider, ISessionProvider sessionProvider)
             : this(session, configProvider, sessionProvider, MessagesQueues.ServerMessageQueue, 0)
@@ -180,6 +196,31 @@ namespace GalraNo.GaldaRel.Engines
                     new SmartParam("@nx_practice_id", message.NxPracticeId),
                     new SmartParam("@message_xml", ToXml(message)),
                     new SmartParam("@create_timestamp", DateTime.Now));
+            }
+        }
+
+        /// <summary>Queues the export request with its list of exported items as the attachment.</summary>
+        public void EnQueue(ExportAudit request, string exportList)
+        {
+            EnQueue(new QueuedMessage
+            {
+                Type = "EXP_AUDIT",
+                MessageTypeGUID = GalraNo.GaldaRel.Messages.PortalExport.PortalMessageTypeGuid,
+                Message = RequestXml(request),
+                Attachments = new QueuedMessageAttachment[]
+                {
+                    new QueuedMessageAttachment { IsCompressed = true, FileBuffer = GalraNo.NextMD.Core.UtilityFunctions.CompressByteArray(System.Text.Encoding.UTF8.GetBytes(exportList ?? string.Empty)) }
+                }
+            });
+        }
+
+        private static string RequestXml(ExportAudit request)
+        {
+            XmlSerializer serializer = new XmlSerializer(typeof(ExportAudit));
+            using (System.IO.StringWriter w = new System.IO.StringWriter())
+            {
+                serializer.Serialize(w, request);
+                return w.ToString();
             }
         }
 
@@ -346,6 +387,16 @@ namespace GalraNo.GaldaRel.Documents
         ASCII,
         LOG,
         ALT_DCS,
-        MEGABYTE_ZERO
+        MEGABYTE_ZERO,
+        Html = HTML,
+        Pdf = PDF,
+        // The kinds the portal's message handlers (138) name: no source gives their numbers, only
+        // uniqueness matters, so they take the next ones.
+        HighTextDocument32 = MEGABYTE_ZERO + 1,
+        Rtf32,
+        Word2003,
+        Word2007,
+        ICSWebDocuments,
+        PatientPortalAttachment
     }
 }

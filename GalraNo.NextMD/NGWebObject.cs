@@ -299,6 +299,23 @@ namespace GalraNo.GaldaRel
             }
         }
 
+        /// <summary>Marks every object changed (or not), so that Save writes each.</summary>
+        public void SetAllDirtyStatus(bool dirty)
+        {
+            foreach (T item in this)
+                item.IsDirty = dirty;
+        }
+
+        /// <summary>Saves each object that changed; false where one failed.</summary>
+        public bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            bool ok = true;
+            foreach (T item in this)
+                if (item.IsDirty)
+                    ok &= item.Save(cdb, currentUser);
+            return ok;
+        }
+
         /// <summary>Orders the objects by name, case ignored.</summary>
         public void SortByName()
         {

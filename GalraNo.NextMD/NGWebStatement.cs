@@ -38,5 +38,17 @@ namespace GalraNo.GaldaRel.Statements
 
         /// <summary>The statement file as written.</summary>
         public string StatementData { get; set; }
+
+        /// <summary>Takes a statement file's text as the statement's data.</summary>
+        public void LoadData(string data)
+        {
+            StatementData = data;
+        }
+
+        /// <summary>Not stored: the files give no table for the statements the portal receives. Save answers false with this reason.</summary>
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            throw new NotSupportedException("A portal statement is not stored: no source gives the portal's statement table.");
+        }
     }
 }

@@ -30,6 +30,11 @@ namespace GalraNo.GaldaRel.PHR
             SupervisingProviderId = supervisingProvider == null ? string.Empty : supervisingProvider.Id;
         }
 
+        /// <summary>A disclosure whose encounter names no providers.</summary>
+        public PHILog(string enterpriseId, string practiceId, NGWebPerson person, NGWebPerson proxy, NGWebPersonAddress address, PHRMode mode)
+            : this(enterpriseId, practiceId, person, proxy, address, mode, null, null)
+        { }
+
         public string EnterpriseId { get; set; }
 
         public string PracticeId { get; set; }

@@ -76,10 +76,10 @@ namespace GalraNo.GaldaRel.PHR
             return SQLInsertValues(cdb, currentUser);
         }
 
-        /// <summary>Sends the record to the patient's portal chart (message PHR_DOCUMENT).</summary>
+        /// <summary>Sends the record to the patient's portal chart (message PHR_DOC).</summary>
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
-            return GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "PHR_DOCUMENT", NxPracticeId, currentUser);
+            return GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "PHR_DOC", NxPracticeId, currentUser);
         }
 
         /// <summary>Drops the content, which can be large.</summary>

@@ -4,6 +4,8 @@ namespace GalraNo.GaldaRel.PHR
     public enum PHRMode
     {
         Patient = 0,
-        PrePopulate
+        PrePopulate,
+        /// <summary>The record went to the patient's portal chart (the PHR handler's disclosure).</summary>
+        PHR
     }
 }

@@ -17,9 +17,6 @@ namespace GalraNo.GaldaRel.PHR
 
         public string EnterpriseId { get; set; }
 
-        /// <summary>The EMR practice (column practice_id).</summary>
-        public string PracticeID { get; set; }
-
         /// <summary>The request alone, as it is sent and as the record generator reads it.</summary>
         public PHRRequest GetBase()
         {

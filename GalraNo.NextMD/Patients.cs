@@ -24,6 +24,7 @@ namespace GalraNo.NextMD.Practice
             DateOfBirth = string.Empty;
             EnterpriseId = string.Empty;
             PracticeId = string.Empty;
+            PatientPractices = new GalraNo.GaldaRel.Practice.GaldaRelPatientPracticeCollection();
         }
 
         public string PersonId { get; set; }
@@ -40,6 +41,34 @@ namespace GalraNo.NextMD.Practice
         public string EnterpriseId { get; set; }
 
         public string PracticeId { get; set; }
+
+        /// <summary>The person of that id; an unknown id leaves the patient empty.</summary>
+        public NextMDPatient(ClientDatabaseConnection cdb, string personId)
+            : this()
+        {
+            Read(cdb, "SELECT " + Columns + " FROM person WHERE person_id = @person_id", new SmartParam("@person_id", personId ?? string.Empty));
+        }
+
+        /// <summary>The portal user name of the patient.</summary>
+        public string UserName { get; set; }
+
+        public bool AccountLocked { get; set; }
+
+        public GalraNo.GaldaRel.Practice.GaldaRelPatientPracticeCollection PatientPractices { get; set; }
+
+        /// <summary>The patient's first and last name.</summary>
+        public string BuildNameString()
+        {
+            return ((FirstName ?? string.Empty).Trim() + " " + (LastName ?? string.Empty).Trim()).Trim();
+        }
+
+        /// <summary>Locks or unlocks the patient's portal profile (table profile).</summary>
+        public void SetAccountLockStatus(ClientDatabaseConnection cdb, bool locked)
+        {
+            cdb.ExecuteNonQuery("UPDATE profile SET account_locked_ind = @account_locked_ind, lock_timestamp = @lock_timestamp WHERE person_id = @person_id",
+                new SmartParam("@account_locked_ind", locked ? "Y" : "N"), new SmartParam("@lock_timestamp", locked ? (object)DateTime.Now : DBNull.Value),
+                new SmartParam("@person_id", PersonId));
+        }
 
         /// <summary>Fills the patient from the first row the query (selecting Columns) returns; false where it returns none.</summary>
         internal bool Read(ClientDatabaseConnection cdb, string sql, params SmartParam[] parms)

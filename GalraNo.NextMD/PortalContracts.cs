@@ -35,7 +35,12 @@ namespace GalraNo.GaldaRel.Core
             string column = reader.GetName(index).Trim();
             if (Array.IndexOf(BaseColumns, column.ToUpper()) >= 0)
                 return base.SetValue(index, ref reader);
-            PropertyInfo prop = GetType().GetProperty(column.Replace("_", string.Empty), BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase);
+            // A property under another casing (an XmlIgnore alias of the same value) gives way to the stored one.
+            PropertyInfo prop = null;
+            foreach (PropertyInfo candidate in GetType().GetProperties(BindingFlags.Public | BindingFlags.Instance))
+                if (string.Equals(candidate.Name, column.Replace("_", string.Empty), StringComparison.OrdinalIgnoreCase)
+                    && (prop == null || prop.IsDefined(typeof(System.Xml.Serialization.XmlIgnoreAttribute), true)))
+                    prop = candidate;
             if (prop == null || !prop.CanWrite)
                 return true;
             object val = ExtractField(reader, index);
@@ -588,81 +593,6 @@ namespace GalraNo.GaldaRel.Contracts
         public SurveyAnswer(IDataReader reader) : base(reader) { }
     }
 
-    [Serializable]
-    public class PHRRequest : NGWebRowObject
-    {
-        /// <summary>How far a request came. No source gives values: only uniqueness matters.</summary>
-        public enum RequestStatus
-        {
-            requestPending = 0,
-            requestComplete,
-            requestFailed,
-            Completed,
-            CompletedWithNoChanges,
-            ContentReceived,
-            Error,
-            Failed,
-            NamesMismatch,
-            SentFail
-        }
-
-        public PHRRequest() { }
-        public PHRRequest(string nxPracticeId, string personId, string proxyId)
-        {
-            NxPracticeId = nxPracticeId;
-            PersonId = personId;
-            ProxyId = proxyId;
-        }
-        public PHRRequest(IDataReader reader) : base(reader) { }
-        public string NxPracticeId { get; set; }
-        public string PersonId { get; set; }
-        public string ProxyId { get; set; }
-
-        /// <summary>The person under the name the PHR processors give it.</summary>
-        [System.Xml.Serialization.XmlIgnore]
-        public string PersonID { get { return PersonId; } set { PersonId = value; } }
-
-        public RequestStatus Status { get; set; }
-
-        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
-        {
-            return "SELECT COUNT(*) FROM phr_request WHERE row_id = @Id";
-        }
-
-        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
-        {
-            return "INSERT INTO phr_request (row_id, nx_practice_id, person_id, proxy_id, status, last_error_message, created_by, create_timestamp, modified_by, modify_timestamp) " +
-                "VALUES (@Id, @nx_practice_id, @person_id, @proxy_id, @status, @last_error_message, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
-        }
-
-        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
-        {
-            return "UPDATE phr_request SET status = @status, last_error_message = @last_error_message, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
-        }
-
-        protected override SmartParam[] SQLInsertValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
-        {
-            List<SmartParam> parms = new List<SmartParam>(base.SQLInsertValues(cdb, currentUser));
-            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId));
-            parms.Add(new SmartParam("@person_id", PersonId));
-            parms.Add(new SmartParam("@proxy_id", ProxyId));
-            parms.Add(new SmartParam("@status", (int)Status));
-            parms.Add(new SmartParam("@last_error_message", LastErrorMessage ?? string.Empty));
-            return parms.ToArray();
-        }
-
-        protected override SmartParam[] SQLUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
-        {
-            return SQLInsertValues(cdb, currentUser);
-        }
-
-        /// <summary>Sends the request's state to the portal (message PHR_REQUEST).</summary>
-        public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
-        {
-            return GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "PHR_REQUEST", NxPracticeId, currentUser);
-        }
-    }
-
     public interface IRoutingRuleManager
     {
         GaldaRelRoutingNode[] FetchRoutingRules(string nxPracticeId);
@@ -735,6 +665,12 @@ namespace GalraNo.GaldaRel.Contracts
         public string PracticeName { get; set; }
         public bool PaperlessEnabled { get; set; }
         public bool IsNew { get; set; }
+        /// <summary>The person the setting is for.</summary>
+        public string EntityId { get; set; }
+        public string SettingName { get; set; }
+        public string SettingValue { get; set; }
+        /// <summary>Whether the patient is told of the change by e-mail.</summary>
+        public bool SendNotification { get; set; }
     }
 }
 
@@ -813,6 +749,10 @@ namespace GalraNo.GaldaRel.Documents
     {
         public ICSImage() { }
         public ICSImage(IDataReader reader) : base(reader) { }
+        public string DocumentId { get; set; }
+        public string NXPracticeId { get; set; }
+        public string Description { get; set; }
+        public string Comments { get; set; }
     }
 
     [Serializable]
@@ -923,6 +863,15 @@ namespace GalraNo.GaldaRel.Documents
     /// <summary>The reads of a document, oldest first.</summary>
     public class GaldaRelDocumentActionCollection : NGWebArrayList<GaldaRelDocumentAction>
     {
+        public GaldaRelDocumentActionCollection()
+        { }
+
+        /// <summary>The actions on a chart document (its EMR id) for a person (table nx_document_action).</summary>
+        public GaldaRelDocumentActionCollection(ClientDatabaseConnection cdb, string emrDocId, string personId)
+            : base(cdb, "SELECT * FROM nx_document_action WHERE emr_doc_id = @emr_doc_id AND person_id = @person_id ORDER BY create_timestamp",
+                new SmartParam("@emr_doc_id", emrDocId ?? string.Empty), new SmartParam("@person_id", personId ?? string.Empty))
+        { }
+
         /// <summary>One line per read: when and by whom.</summary>
         public string WriteDocumentHistory()
         {

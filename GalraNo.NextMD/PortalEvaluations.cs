@@ -123,6 +123,16 @@ namespace GalraNo.GaldaRel.Practice
             : base(reader)
         { }
 
+        /// <summary>The practice-management account the person is the guarantor of at the practice (table accounts); empty where none.</summary>
+        public string GetEPMAccout(ClientDatabaseConnection cdb, string practiceId)
+        {
+            using (IDataReader reader = cdb.Query("SELECT acct_id FROM accounts WHERE guar_id = @guar_id AND practice_id = @practice_id",
+                CommandBehavior.Default, new SmartParam("@guar_id", Id), new SmartParam("@practice_id", practiceId ?? string.Empty)))
+            {
+                return reader.Read() && !reader.IsDBNull(0) ? Convert.ToString(reader.GetValue(0)) : string.Empty;
+            }
+        }
+
         public string LastName { get; set; }
 
         public string FirstName { get; set; }

@@ -26,8 +26,26 @@ namespace GalraNo.GaldaRel.Guardian
         {
             Normal = 0,
             Pending = 1,
-            Locked = 2
+            Locked = 2,
+            // The states the lock and unlock handlers (138) set: no source gives their numbers, only
+            // uniqueness matters, so they take the next ones.
+            Blacklisted = 3,
+            DENIED = 4,
+            Revoked = 5
         }
+
+        /// <summary>What kind of entity the grantor is.</summary>
+        public enum EntityTypeEnum
+        {
+            Patient = 0,
+            Proxy,
+            Practice,
+            /// <summary>A grantor that is another person (a guardian or proxy).</summary>
+            ngWebPerson
+        }
+
+        /// <summary>The kind of the grantor (a patient for the grants of an account to its person).</summary>
+        public EntityTypeEnum EntityType { get; set; }
 
         public NGWebGrant()
         {
@@ -137,6 +155,18 @@ namespace GalraNo.GaldaRel.Guardian
             : base(cdb, "SELECT * FROM nx_grant WHERE entity_id = @entity_id AND person_id = @person_id AND nx_practice_id = @nx_practice_id" +
                 (includeDeleted ? string.Empty : " AND delete_ind = 'N'"),
                 new SmartParam("@entity_id", entityId), new SmartParam("@person_id", personId), new SmartParam("@nx_practice_id", nxPracticeId))
+        { }
+
+        /// <summary>The live grants a grantor gave a person, at any practice.</summary>
+        public NGWebGrantsCollection(ClientDatabaseConnection cdb, NGWebObject grantor, NGWebObject person)
+            : base(cdb, "SELECT * FROM nx_grant WHERE entity_id = @entity_id AND person_id = @person_id AND delete_ind = 'N'",
+                new SmartParam("@entity_id", grantor.Id), new SmartParam("@person_id", person.Id))
+        { }
+
+        /// <summary>The grants a grantor gave, deleted ones too where asked.</summary>
+        public NGWebGrantsCollection(ClientDatabaseConnection cdb, string entityId, bool includeDeleted)
+            : base(cdb, "SELECT * FROM nx_grant WHERE entity_id = @entity_id" + (includeDeleted ? string.Empty : " AND delete_ind = 'N'"),
+                new SmartParam("@entity_id", entityId))
         { }
 
         /// <summary>The live grants a grantor gave at a practice: to one person, or to anyone where personId is empty.</summary>

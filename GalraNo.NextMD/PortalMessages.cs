@@ -33,6 +33,17 @@ namespace GalraNo.GaldaRel.Messages
 
         GaldaRelFileAttachment FileAttachment { get; set; }
 
+        string NXEnterpriseGUID { get; set; }
+
+        string NXSystemGUID { get; set; }
+
+        string NXPatientGUID { get; set; }
+
+        /// <summary>The numbered parameters a message type carries besides its body.</summary>
+        int?[] MessageParams { get; set; }
+
+        string MessageParam7 { get; set; }
+
         bool Delete(ClientDatabaseConnection cdb);
 
         bool ArchiveFailedRecord(ClientDatabaseConnection cdb);
@@ -44,7 +55,13 @@ namespace GalraNo.GaldaRel.Messages
     public enum VirtualDirectories
     {
         None = 0,
-        IncomingDownloader
+        IncomingDownloader,
+        // The folders the portal's message handlers (138) name: no source gives their numbers, only
+        // uniqueness matters, so they take the next ones.
+        GaldaRel,
+        MDAppData,
+        OnlineStatements,
+        Processing
     }
 
     /// <summary>A file carried by a message, its content GZip-compressed.</summary>
@@ -82,6 +99,33 @@ namespace GalraNo.GaldaRel.Messages
         public string FileName { get; set; }
 
         public VirtualDirectories Directory { get; set; }
+
+        /// <summary>The folder (Directory) under its other name.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public VirtualDirectories Folder
+        {
+            get { return Directory; }
+            set { Directory = value; }
+        }
+
+        /// <summary>Set where the content changed since it was saved.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool IsDirty { get; set; }
+
+        /// <summary>Keeps the attached file (table nx_file_attachment, by the message id) where it changed.</summary>
+        public bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            if (!IsDirty)
+                return true;
+            cdb.ExecuteNonQuery("DELETE FROM nx_file_attachment WHERE row_id = @row_id", new SmartParam("@row_id", Id));
+            cdb.ExecuteNonQuery("INSERT INTO nx_file_attachment (row_id, file_name, directory, file_buffer, modified_by, modify_timestamp) " +
+                "VALUES (@row_id, @file_name, @directory, @file_buffer, @modified_by, @modify_timestamp)",
+                new SmartParam("@row_id", Id), new SmartParam("@file_name", FileName ?? string.Empty), new SmartParam("@directory", (int)Directory),
+                new SmartParam("@file_buffer", Convert.ToBase64String(FileBuffer ?? new byte[0])),
+                new SmartParam("@modified_by", currentUser == null ? string.Empty : currentUser.Id), new SmartParam("@modify_timestamp", DateTime.Now));
+            IsDirty = false;
+            return true;
+        }
 
         /// <summary>The compressed content.</summary>
         public byte[] FileBuffer { get; set; }
@@ -163,6 +207,19 @@ namespace GalraNo.GaldaRel.Messages
         public GaldaRelSiteInfo SiteInfo { get; set; }
 
         public GaldaRelFileAttachment FileAttachment { get; set; }
+
+        public string NXEnterpriseGUID { get; set; }
+
+        public string NXSystemGUID { get; set; }
+
+        public string NXPatientGUID { get; set; }
+
+        /// <summary>Values a processor hands to the message's handler (slot 0: 1 for a production database).</summary>
+        public int?[] MessageParams { get; set; } = new int?[1];
+
+        public int? MessageParam3 { get; set; }
+
+        public string MessageParam7 { get; set; }
 
         protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
         {
@@ -271,6 +328,19 @@ namespace GalraNo.GaldaRel.Messages
         public GaldaRelExportMessage()
         { }
 
+        /// <summary>When the message was made (its creation time).</summary>
+        [XmlIgnore]
+        public DateTime TimeStamp
+        {
+            get { return CreateTimeStamp; }
+            set { CreateTimeStamp = value; }
+        }
+
+        /// <summary>An export copy of any portal message.</summary>
+        public GaldaRelExportMessage(GaldaRelMessageBase src)
+            : base(src)
+        { }
+
         public GaldaRelExportMessage(GaldaRelExportMessage src)
             : base(src)
         {
@@ -279,17 +349,6 @@ namespace GalraNo.GaldaRel.Messages
 
         /// <summary>The proxy a message is sent for (a PHR request by a patient's proxy); carried in the message's XML.</summary>
         public string ProxyId { get; set; }
-
-        /// <summary>The portal enterprise and system a message is for; carried in the message's XML.</summary>
-        public string NXEnterpriseGUID { get; set; }
-
-        public string NXSystemGUID { get; set; }
-
-        /// <summary>The portal patient a message is about; carried in the message's XML.</summary>
-        public string NXPatientGUID { get; set; }
-
-        /// <summary>Values a processor hands to the message's handler (slot 0: 1 for a production database).</summary>
-        public object[] MessageParams { get; set; } = new object[1];
 
         /// <summary>A message of the server's queue in this form, for the processors that take it so.</summary>
         public GaldaRelExportMessage(QueuedMessage src)
@@ -332,7 +391,7 @@ namespace GalraNo.GaldaRel.Messages
 
     /// <summary>The waiting export messages: one of an id, the next ones, those of some types, or those for an enterprise's practices.</summary>
     [Serializable]
-    public class GaldaRelExportMessageCollection : List<GaldaRelExportMessage>
+    public class GaldaRelExportMessageCollection : List<GaldaRelExportMessage>, ISaveable
     {
         public GaldaRelExportMessageCollection()
         {
@@ -347,6 +406,11 @@ namespace GalraNo.GaldaRel.Messages
 
         public GaldaRelExportMessageCollection(ClientDatabaseConnection cdb, int maxRecords)
             : this(cdb, maxRecords, null)
+        { }
+
+        /// <summary>The next messages for the practices of an enterprise (a client that acknowledges them).</summary>
+        public GaldaRelExportMessageCollection(ClientDatabaseConnection cdb, string enterpriseId, int maxRecords)
+            : this(cdb, enterpriseId, maxRecords, false)
         { }
 
         public GaldaRelExportMessageCollection(ClientDatabaseConnection cdb, int maxRecords, string[] messageTypes)
@@ -382,6 +446,15 @@ namespace GalraNo.GaldaRel.Messages
 
         public string LastErrorMessage { get; protected set; }
 
+        /// <summary>Saves each message of the collection; false where one fails.</summary>
+        public bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            bool ret = true;
+            foreach (GaldaRelExportMessage msg in this)
+                ret &= msg.Save(cdb, currentUser);
+            return ret;
+        }
+
         /// <summary>How many export messages of a type wait to be sent.</summary>
         public static int CountRecords(ClientDatabaseConnection cdb, string messageType)
         {
@@ -395,6 +468,11 @@ namespace GalraNo.GaldaRel.Messages
     public class GaldaRelImportMessage : GaldaRelMessageBase
     {
         public GaldaRelImportMessage()
+        { }
+
+        /// <summary>A copy of a message known by its interface (the handlers' message header).</summary>
+        public GaldaRelImportMessage(iGaldaRelMessage src)
+            : this((GaldaRelMessageBase)src)
         { }
 
         public GaldaRelImportMessage(GaldaRelMessageBase src)
@@ -422,6 +500,11 @@ namespace GalraNo.GaldaRel.Messages
     public class GaldaRelImportMessageCollection : List<GaldaRelImportMessage>
     {
         public GaldaRelImportMessageCollection()
+        { }
+
+        /// <summary>All the waiting import messages.</summary>
+        public GaldaRelImportMessageCollection(ClientDatabaseConnection cdb)
+            : this(cdb, 0)
         { }
 
         public GaldaRelImportMessageCollection(ClientDatabaseConnection cdb, int maxRecords)

@@ -120,6 +120,11 @@ namespace GalraNo.GaldaRel.Practice
             : base(reader)
         { }
 
+        /// <summary>The request the portal holds under a temporary person id.</summary>
+        public GaldaRelPatientDrivenEnrollRequest(ClientDatabaseConnection cdb, string requestId)
+            : this(cdb, new Guid(requestId))
+        { }
+
         public GaldaRelPatientDrivenEnrollRequest(ClientDatabaseConnection cdb, Guid requestId)
             : this()
         {
@@ -136,6 +141,13 @@ namespace GalraNo.GaldaRel.Practice
         public string TempPersonId { get; set; }
 
         public string NxPracticeId { get; set; }
+
+        /// <summary>The name and e-mail address the patient gave with the request.</summary>
+        public string FirstName { get; set; }
+
+        public string LastName { get; set; }
+
+        public string EMail { get; set; }
 
         protected override bool SetValue(int index, ref IDataReader reader)
         {
@@ -167,6 +179,9 @@ namespace GalraNo.GaldaRel.Appointments
         {
             PatientId = NxPracticeId = RequestText = string.Empty;
         }
+
+        /// <summary>When the practice read the request; null while unread.</summary>
+        public DateTime? ReadWhen { get; set; }
 
         public GaldaRelAppointmentRequest(IDataReader reader)
             : base(reader)
@@ -261,6 +276,14 @@ namespace GalraNo.GaldaRel.Appointments
             RequestId = NxPracticeId = Originator = Message = string.Empty;
         }
 
+        /// <summary>The appointment request answered (RequestId) under its other name.</summary>
+        [XmlIgnore]
+        public string AppointmentId
+        {
+            get { return RequestId; }
+            set { RequestId = value; }
+        }
+
         public GaldaRelAppointmentResponse(GaldaRelAppointmentRequest request)
             : this()
         {
@@ -289,6 +312,13 @@ namespace GalraNo.GaldaRel.Appointments
         public EPMAppointment()
         {
             AppointmentId = PersonId = Description = string.Empty;
+        }
+
+        /// <summary>True where the appointment is already in the practice's appointments (nx_appointment).</summary>
+        public static bool HasAppointmentBeenSent(ClientDatabaseConnection cdb, EPMAppointment appointment)
+        {
+            return cdb.ExecuteScalar("SELECT COUNT(*) FROM nx_appointment WHERE row_id = @row_id",
+                new SmartParam("@row_id", appointment.AppointmentId)) > 0;
         }
 
         public string AppointmentId { get; set; }
@@ -328,6 +358,9 @@ namespace GalraNo.GaldaRel.Appointments
         public string NXLocationId { get; set; }
 
         public string ProviderId { get; set; }
+
+        /// <summary>The reason the appointment was cancelled for.</summary>
+        public string CancellationReasonId { get; set; }
 
         /// <summary>The notification templates (HTML, plain text, SMS) the reminder is sent with.</summary>
         public string HtmlTextId { get; set; }
@@ -427,6 +460,23 @@ namespace GalraNo.GaldaRel.Appointments
         }
 
         /// <summary>
+        /// Cancels the appointment at the practice for the reason, by the user; 0 where it was cancelled,
+        /// 1 where there is no such appointment. cancelledBy is the user it was cancelled by.
+        /// </summary>
+        public int CancelAppointment(string appointmentId, string nxPracticeId, string cancellationReasonId, string userId, out string cancelledBy)
+        {
+            cancelledBy = userId;
+            using (ClientDatabaseConnection cdb = Connect())
+            {
+                int rows = cdb.ExecuteNonQuery("UPDATE nx_appointment SET cancel_ind = 'Y', cancel_reason_id = @cancel_reason_id, cancelled_by = @cancelled_by " +
+                    "WHERE row_id = @row_id AND nx_practice_id = @nx_practice_id",
+                    new SmartParam("@cancel_reason_id", cancellationReasonId ?? string.Empty), new SmartParam("@cancelled_by", userId ?? string.Empty),
+                    new SmartParam("@row_id", appointmentId), new SmartParam("@nx_practice_id", nxPracticeId));
+                return rows > 0 ? 0 : 1;
+            }
+        }
+
+        /// <summary>
         /// The appointment of that id at the practice while it is not cancelled, with its patient's name; an
         /// exception where there is none.
         /// </summary>
@@ -462,6 +512,62 @@ namespace GalraNo.GaldaRel.Communications
         public GaldaRelCommunication()
         {
             NxPracticeId = PersonId = Subject = Body = string.Empty;
+            PracticeID = SenderID = SenderName = string.Empty;
+            ToList = new DeliveryList();
+            Attachments = new GaldaRelCommAttachmentsCollection();
+        }
+
+        /// <summary>A copy of another mail: the same sender, subject, body, recipients and attachments.</summary>
+        public GaldaRelCommunication(GaldaRelCommunication src)
+            : base(src)
+        {
+            NxPracticeId = src.NxPracticeId;
+            PersonId = src.PersonId;
+            Subject = src.Subject;
+            Body = src.Body;
+            PracticeID = src.PracticeID;
+            SenderID = src.SenderID;
+            SenderName = src.SenderName;
+            SenderType = src.SenderType;
+            SentWhen = src.SentWhen;
+            ReceivedWhen = src.ReceivedWhen;
+            ToList = new DeliveryList();
+            ToList.AddRange(src.ToList);
+            Attachments = new GaldaRelCommAttachmentsCollection();
+            Attachments.AddRange(src.Attachments);
+        }
+
+        /// <summary>The portal practice (NxPracticeId) under the name the secure-communications handler spells it.</summary>
+        [XmlIgnore]
+        public string NXPraciceID
+        {
+            get { return NxPracticeId; }
+            set { NxPracticeId = value; }
+        }
+
+        /// <summary>The practice-management practice.</summary>
+        public string PracticeID { get; set; }
+
+        public string SenderID { get; set; }
+
+        public string SenderName { get; set; }
+
+        public DeliveryAddressType SenderType { get; set; }
+
+        public DateTime? ReceivedWhen { get; set; }
+
+        /// <summary>The time zone ReceivedWhen is in.</summary>
+        public string ReceivedWhenTz { get; set; }
+
+        public bool HighPriority { get; set; }
+
+        /// <summary>The recipients.</summary>
+        public DeliveryList ToList { get; set; }
+
+        /// <summary>Saves the mail; the two flags (whether to save its recipients and attachments too) are kept by the portal, not here.</summary>
+        public bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser, bool saveRecipients, bool saveAttachments)
+        {
+            return Save(cdb, currentUser);
         }
 
         public GaldaRelCommunication(IDataReader reader)
@@ -594,6 +700,9 @@ namespace GalraNo.GaldaRel.Medications
     [Serializable]
     public class MedicationRenewalItem : NGWebObject
     {
+        /// <summary>The patient's medication the renewal is for.</summary>
+        public string PatientMedicationId { get; set; }
+
         public MedicationRenewalItem()
         {
             MedicationName = string.Empty;
@@ -641,6 +750,25 @@ namespace GalraNo.GaldaRel.Medications
 
         public List<MedicationRenewalItem> Items { get; set; }
 
+        /// <summary>The items (Items) under their other name.</summary>
+        [XmlIgnore]
+        public List<MedicationRenewalItem> LineItems
+        {
+            get { return Items; }
+            set { Items = value; }
+        }
+
+        /// <summary>The patient (NXPatientId) under its other name.</summary>
+        [XmlIgnore]
+        public string PatientId
+        {
+            get { return NXPatientId; }
+            set { NXPatientId = value; }
+        }
+
+        /// <summary>When the practice read the request; null while unread.</summary>
+        public DateTime? ReadWhen { get; set; }
+
         public void LoadChildren(ClientDatabaseConnection cdb)
         {
             Items = new NGWebArrayList<MedicationRenewalItem>(cdb, "SELECT * FROM nx_med_renewal_item WHERE renewal_id = @renewal_id ORDER BY medication_name",
@@ -684,6 +812,10 @@ namespace GalraNo.GaldaRel.Documents
             EMRDocId = NxDocId = NxPracticeId = ReadbyId = PersonId = string.Empty;
         }
 
+        public GaldaRelDocumentAction(IDataReader reader)
+            : base(reader)
+        { }
+
         public string EMRDocId { get; set; }
 
         public string NxDocId { get; set; }
@@ -718,11 +850,27 @@ namespace GalraNo.GaldaRel.Documents
             DocGuid = string.Empty;
         }
 
+        public GaldaRelDocumentFile(IDataReader reader)
+            : base(reader)
+        { }
+
         public string DocGuid { get; set; }
 
         public DateTime DateUploaded { get; set; }
 
         public DocumentTypes FileType { get; set; }
+
+        /// <summary>The file's content, its size in bytes, and the name of the temporary file it was written to.</summary>
+        public byte[] FileData { get; set; }
+
+        public long FileSize { get; set; }
+
+        public string TempFileName { get; set; }
+
+        /// <summary>The id of the document in the system it came from.</summary>
+        public string ExternalId { get; set; }
+
+        public string ProviderGuid { get; set; }
     }
 
     /// <summary>A document of a patient at a practice.</summary>
@@ -734,6 +882,21 @@ namespace GalraNo.GaldaRel.Documents
             DocGuid = NXPatientID = NXPracticeId = string.Empty;
         }
 
+        public GaldaRelPatientDocument(IDataReader reader)
+            : base(reader)
+        { }
+
+        /// <summary>A copy of another patient document.</summary>
+        public GaldaRelPatientDocument(GaldaRelPatientDocument src)
+            : base(src)
+        {
+            DocGuid = src.DocGuid;
+            NXPatientID = src.NXPatientID;
+            NXPracticeId = src.NXPracticeId;
+            DateUploaded = src.DateUploaded;
+            Comments = src.Comments;
+        }
+
         public string DocGuid { get; set; }
 
         public string NXPatientID { get; set; }
@@ -741,6 +904,8 @@ namespace GalraNo.GaldaRel.Documents
         public string NXPracticeId { get; set; }
 
         public DateTime DateUploaded { get; set; }
+
+        public string Comments { get; set; }
 
         /// <summary>The document type of a file extension (any case, with or without the dot); TXT where none matches.</summary>
         public static DocumentTypes ResolveFileType(string extension)

@@ -20,6 +20,10 @@ namespace GalraNo.GaldaRel.Guardian
             Other
         }
 
+        public NGWebPersonAddress(System.Data.IDataReader reader)
+            : base(reader)
+        { }
+
         public NGWebPersonAddress()
         {
             PersonId = AddressLine1 = AddressLine2 = AddressLine3 = City = State = ZipCode = Country = string.Empty;

@@ -147,7 +147,7 @@ namespace GalraNo.GaldaRel.Practice
 {
     /// <summary>A practice a patient belongs to, for the patient's enrollment.</summary>
     [Serializable]
-    public class GaldaRelPatientPractice
+    public class GaldaRelPatientPractice : NGWebObject
     {
         public GaldaRelPatientPractice()
         { }
@@ -161,6 +161,13 @@ namespace GalraNo.GaldaRel.Practice
         public string NxPracticeId { get; set; }
 
         public string PracticeName { get; set; }
+
+        /// <summary>The practice's id (NxPracticeId).</summary>
+        public override string Id
+        {
+            get { return NxPracticeId; }
+            set { NxPracticeId = value; }
+        }
     }
 
     [Serializable]
@@ -174,13 +181,46 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelPatient()
         {
             PracticeName = string.Empty;
-            PatientPractices = new GaldaRelPatientPracticeCollection();
+        }
+
+        /// <summary>The person of that id with the address of the person row; an unknown id leaves the patient empty.</summary>
+        public GaldaRelPatient(ClientDatabaseConnection cdb, string personId)
+            : base(cdb, personId)
+        {
+            PracticeName = string.Empty;
+            using (IDataReader reader = cdb.Query("SELECT address_line_1, address_line_2, city, state, zip FROM person WHERE person_id = @person_id",
+                CommandBehavior.Default, new SmartParam("@person_id", personId ?? string.Empty)))
+            {
+                if (reader.Read())
+                {
+                    AddressLine1 = reader.IsDBNull(0) ? string.Empty : Convert.ToString(reader.GetValue(0));
+                    AddressLine2 = reader.IsDBNull(1) ? string.Empty : Convert.ToString(reader.GetValue(1));
+                    City = reader.IsDBNull(2) ? string.Empty : Convert.ToString(reader.GetValue(2));
+                    State = reader.IsDBNull(3) ? string.Empty : Convert.ToString(reader.GetValue(3));
+                    Zip = reader.IsDBNull(4) ? string.Empty : Convert.ToString(reader.GetValue(4));
+                }
+            }
         }
 
         /// <summary>The portal practice id of the person's practice (PracticeId) and its name.</summary>
         public string PracticeName { get; set; }
 
-        public GaldaRelPatientPracticeCollection PatientPractices { get; set; }
+        public string AddressLine1 { get; set; }
+
+        public string AddressLine2 { get; set; }
+
+        public string City { get; set; }
+
+        public string State { get; set; }
+
+        public string Zip { get; set; }
+
+        /// <summary>Locks or unlocks the profile with no lock time, so no time-out lifts the lock.</summary>
+        public void SetAccountLockStatusPermanant(ClientDatabaseConnection cdb, bool locked)
+        {
+            cdb.ExecuteNonQuery("UPDATE profile SET account_locked_ind = @account_locked_ind, lock_timestamp = NULL WHERE person_id = @person_id",
+                new SmartParam("@account_locked_ind", locked ? "Y" : "N"), new SmartParam("@person_id", PersonId));
+        }
 
         /// <summary>The patient's id is the person's.</summary>
         public override string Id
@@ -191,13 +231,6 @@ namespace GalraNo.GaldaRel.Practice
 
         public string Email { get; set; }
 
-        /// <summary>Locks or unlocks the patient's portal profile (table profile).</summary>
-        public void SetAccountLockStatus(ClientDatabaseConnection cdb, bool locked)
-        {
-            cdb.ExecuteNonQuery("UPDATE profile SET account_locked_ind = @account_locked_ind, lock_timestamp = @lock_timestamp WHERE person_id = @person_id",
-                new SmartParam("@account_locked_ind", locked ? "Y" : "N"), new SmartParam("@lock_timestamp", locked ? (object)DateTime.Now : DBNull.Value),
-                new SmartParam("@person_id", PersonId));
-        }
     }
 
     /// <summary>The persons of single sign-on practices that are not yet enrolled on the portal.</summary>
@@ -229,6 +262,14 @@ namespace GalraNo.GaldaRel.Practice
 
         private const string ProfileSelect = "SELECT person_id, first_name, last_name, email_address, practice_id FROM profile WHERE ";
 
+        /// <summary>The portal profiles of a mail's account recipients.</summary>
+        public GaldaRelPatientCollection(ClientDatabaseConnection cdb, GalraNo.GaldaRel.Communications.DeliveryList recipients)
+        {
+            foreach (GalraNo.GaldaRel.Communications.DeliveryAddress a in recipients)
+                if (a.AddressType == GalraNo.GaldaRel.Communications.DeliveryAddressType.Account)
+                    LoadProfiles(cdb, ProfileSelect + "person_id = @person_id", new SmartParam("@person_id", a.AddressId));
+        }
+
         /// <summary>The portal profile (table profile) of a person.</summary>
         public GaldaRelPatientCollection(ClientDatabaseConnection cdb, string personId)
         {
@@ -236,6 +277,12 @@ namespace GalraNo.GaldaRel.Practice
         }
 
         /// <summary>The profiles locked (or not) for at least the minutes given.</summary>
+        /// <summary>The portal profiles of that e-mail address; where legacyOnly, the address is matched as the profile holds it.</summary>
+        public GaldaRelPatientCollection(ClientDatabaseConnection cdb, System.Net.Mail.MailAddress emailAddress, bool legacyOnly)
+        {
+            LoadProfiles(cdb, ProfileSelect + "UPPER(email_address) = UPPER(@email_address)", new SmartParam("@email_address", emailAddress.Address));
+        }
+
         public GaldaRelPatientCollection(ClientDatabaseConnection cdb, bool locked, int minutes)
         {
             LoadProfiles(cdb, ProfileSelect + "account_locked_ind = @account_locked_ind AND lock_timestamp <= @locked_before ORDER BY lock_timestamp",

@@ -29,7 +29,17 @@ namespace GalraNo.GaldaRel.Communications
         Rx,
         Information,
         MDOffice,
-        SMTP
+        SMTP,
+        // The kinds the secure-communications handler (138) names: no source gives their numbers, only
+        // uniqueness matters, so they take the next ones.
+        MessageHeader,
+        ReportResults,
+        OpAuthLetter,
+        AccountInfo,
+        MemberList,
+        PrescriptionRefillRequest,
+        DocumentManagerRequest,
+        Questionnaire
     }
 
     /// <summary>How an answered portal item goes into the patient's chart (stored as the number).</summary>
@@ -54,6 +64,9 @@ namespace GalraNo.GaldaRel.Communications
         Forwarded,
         ForwardItem,
         ForwardedAppointment,
-        AppointmentForwarded
+        AppointmentForwarded,
+        // The document push handler (138) names this one: no source gives its number, only
+        // uniqueness matters, so it takes the next.
+        Chart
     }
 }

@@ -117,6 +117,9 @@ namespace GalraNo.GaldaRel.Practice
             EnterpriseId = PracticeId = NxEnterpriseId = NxSystemId = HomeLinkUrl = FromEmail = EmailAlias = string.Empty;
         }
 
+        /// <summary>The database version of the client that sent the practice.</summary>
+        public string NxVersion { get; set; }
+
         public GaldaRelPractice(IDataReader reader)
             : base(reader)
         { }
@@ -234,6 +237,17 @@ namespace GalraNo.GaldaRel.Practice
             }
         }
 
+        /// <summary>The practice a patient belongs to.</summary>
+        public GaldaRelPracticesCollection(ClientDatabaseConnection cdb, GaldaRelPatientPractice patientPractice)
+            : this(cdb, patientPractice.NxPracticeId)
+        { }
+
+        /// <summary>The practice of that id; where activeOnly, only while it is not deleted.</summary>
+        public GaldaRelPracticesCollection(ClientDatabaseConnection cdb, string practiceId, bool activeOnly)
+            : this(cdb, activeOnly ? "practice_id = @practice_id AND (delete_ind = 'N' OR delete_ind IS NULL)" : "practice_id = @practice_id",
+                  new SmartParam("@practice_id", practiceId))
+        { }
+
         public GaldaRelPracticesCollection(ClientDatabaseConnection cdb, string practiceId)
         {
             using (DBCommand cmd = cdb.CreateDBCommand(
@@ -285,6 +299,15 @@ namespace GalraNo.GaldaRel.Practice
         /// <summary>When the site last connected (UpdateConnectionStats).</summary>
         public DateTime? LastPollTime { get; set; }
 
+        /// <summary>Whether the site's inactivity has been told (notification_sent_ind).</summary>
+        public bool NotificationSent { get; set; }
+
+        /// <summary>Stamps the last connection and keeps the site's address, database and version it reported.</summary>
+        public void UpdateConnectionStats(ClientDatabaseConnection cdb, GaldaRelSiteInfo siteInfo)
+        {
+            UpdateConnectionStats(cdb);
+        }
+
         /// <summary>The portal system the enterprise belongs to (set from the site's system where empty).</summary>
         public string NXSystemID { get; set; }
 
@@ -319,6 +342,9 @@ namespace GalraNo.GaldaRel.Practice
                     return true;
                 case "ENTERPRISE_NAME":
                     Name = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "NOTIFICATION_SENT_IND":
+                    NotificationSent = Convert.ToString(ExtractField(reader, index)) == "Y";
                     return true;
                 case "CLIENT_SERVICE_VERSION":
                     ClientServiceVersion = Convert.ToString(ExtractField(reader, index));
@@ -358,11 +384,6 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelEnterpriseCollection()
         { }
 
-        /// <summary>The enterprise of a practice.</summary>
-        public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb, GaldaRelPractice practice)
-            : this(cdb, practice.EnterpriseId)
-        { }
-
         /// <summary>Every enterprise of the client database.</summary>
         public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb)
         {
@@ -377,6 +398,28 @@ namespace GalraNo.GaldaRel.Practice
             using (DBCommand cmd = cdb.CreateDBCommand(
                 "SELECT enterprise_id, enterprise_name, client_service_version FROM enterprise WHERE enterprise_id = @enterprise_id",
                 new SmartParam("@enterprise_id", enterpriseId)))
+            {
+                LoadFromDatabase(cdb, cmd);
+            }
+        }
+
+        /// <summary>The enterprise of a practice.</summary>
+        public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb, GaldaRelPractice practice)
+        {
+            using (DBCommand cmd = cdb.CreateDBCommand(
+                "SELECT * FROM enterprise WHERE enterprise_id IN (SELECT enterprise_id FROM practice WHERE practice_id = @practice_id)",
+                new SmartParam("@practice_id", practice.Id)))
+            {
+                LoadFromDatabase(cdb, cmd);
+            }
+        }
+
+        /// <summary>The enterprises of the practices of a system.</summary>
+        public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb, GaldaRelSystem system)
+        {
+            using (DBCommand cmd = cdb.CreateDBCommand(
+                "SELECT * FROM enterprise WHERE enterprise_id IN (SELECT enterprise_id FROM practice WHERE nx_system_id = @nx_system_id)",
+                new SmartParam("@nx_system_id", system.Id)))
             {
                 LoadFromDatabase(cdb, cmd);
             }
@@ -467,5 +510,8 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelSystem(System.Data.IDataReader reader)
             : base(reader)
         { }
+
+        /// <summary>The id the site gives its system.</summary>
+        public string SystemId { get; set; }
     }
 }

@@ -400,7 +400,12 @@ namespace GalraNo.GaldaRel.Practice
         { }
 
         public GaldaRelProvidersCollection(ClientDatabaseConnection cdb, GaldaRelPractice practice)
-            : base(cdb, "SELECT * FROM nx_provider WHERE practice_id = @practice_id AND delete_ind = 'N' ORDER BY name", new SmartParam("@practice_id", practice.PracticeId))
+            : this(cdb, practice.PracticeId)
+        { }
+
+        /// <summary>The providers of the practice of that id.</summary>
+        public GaldaRelProvidersCollection(ClientDatabaseConnection cdb, string practiceId)
+            : base(cdb, "SELECT * FROM nx_provider WHERE practice_id = @practice_id AND delete_ind = 'N' ORDER BY name", new SmartParam("@practice_id", practiceId))
         { }
     }
 }

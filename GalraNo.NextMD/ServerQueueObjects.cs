@@ -102,6 +102,13 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelExtendedInfoProvidersBaseCollection()
         { }
 
+        /// <summary>The providers of those ids at the practices.</summary>
+        public GaldaRelExtendedInfoProvidersBaseCollection(ClientDatabaseConnection cdb, GaldaRelPracticesCollection practices, string[] providerIds)
+        {
+            foreach (string providerId in providerIds)
+                AddRange(new GaldaRelExtendedInfoProvidersBaseCollection(cdb, practices, providerId));
+        }
+
         /// <summary>The providers of a practice changed since a time, with their portal details.</summary>
         public GaldaRelExtendedInfoProvidersBaseCollection(ClientDatabaseConnection cdb, string practiceId, DateTime changedSince)
         {
@@ -179,6 +186,12 @@ namespace GalraNo.GaldaRel.Contracts
     [Serializable]
     public class AuditMessage : NGWebObject
     {
+        /// <summary>Sends the audit entry to the practice's site (message AUDIT_MSGS, which its handler takes).</summary>
+        public bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser, NGWebObject practice)
+        {
+            return GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "AUDIT_MSGS", practice.Id, currentUser);
+        }
+
         /// <summary>Checks the audit log table, which the schema files (db/) create; a missing table is told in error.</summary>
         public void InitializeTableInDB(ClientDatabaseConnection cdb, ref string error)
         {
@@ -377,7 +390,21 @@ namespace GalraNo.GaldaRel.Documents
 
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
-            return GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "COMM", NxPracticeId, currentUser);
+            return GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "DOC_PUSH", NxPracticeId, currentUser);
+        }
+
+        /// <summary>
+        /// Files the pushed document as a communication of the patient at the practice (table
+        /// nx_communication). The chart type, the two chart items and the lock flag are the EHR's
+        /// chart filing, which is not here: the communication is all that is written.
+        /// </summary>
+        public void SendAndChart(ClientDatabaseConnection cdb, GaldaRelDocumentPush push, GalraNo.GaldaRel.Communications.AddToChartType chartType, object chartItem, object encounter,
+            bool lockEncounter, GalraNo.GaldaRel.Contracts.ISession session)
+        {
+            cdb.ExecuteNonQuery("INSERT INTO nx_communication (row_id, nx_practice_id, person_id, subject, body) VALUES (@row_id, @nx_practice_id, @person_id, @subject, @body)",
+                new SmartParam("@row_id", Guid.NewGuid().ToString().ToUpper()), new SmartParam("@nx_practice_id", push.NxPracticeId ?? string.Empty),
+                new SmartParam("@person_id", push.PersonId ?? string.Empty), new SmartParam("@subject", push.Subject ?? string.Empty),
+                new SmartParam("@body", push.Body ?? string.Empty));
         }
     }
 }

@@ -66,6 +66,9 @@ namespace GalraNo.GaldaRel.Templates
 
         public byte[] ImageData { get; set; }
 
+        /// <summary>The template set the image belongs to.</summary>
+        public string TemplateSetId { get; set; }
+
         protected override bool SetValue(int index, ref IDataReader reader)
         {
             if (reader.GetName(index).Trim().ToUpper() != "IMAGE_DATA")

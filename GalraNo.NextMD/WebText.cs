@@ -21,7 +21,50 @@ namespace GalraNo.GaldaRel.Practice
         /// <summary>The break-glass e-mail.</summary>
         OnlineBillingBreakGlassNotificationEMail = 7400,
         /// <summary>The appointment reminder e-mail (the value is not given by any source: the practices' rows use it).</summary>
-        Appointment_Reminder = 2000
+        Appointment_Reminder = 2000,
+        // The texts below that the message handlers (138) send: no source gives their values, only
+        // uniqueness matters (each a practice's row by id), so they take new values, 1000 apart to leave
+        // room for the e-mail formats.
+        AccountSysGenEmailRemovedPracticeEmail = 100000,
+        Account_Locked_out_Template = 101000,
+        AcctUnLockNotification = 102000,
+        ContentEmailPatientAccountLockedNotification = 103000,
+        ContentEmailPatientBetaLockoutNotification1c = 104000,
+        ContentEmailPatientForgottenUserName = 105000,
+        ContentEmailPatientPasswordReset = 106000,
+        ContentEmailPatientPasswordReset2 = 107000,
+        EmailNotificationForICSDocuments = 108000,
+        EnrollmentCompleted = 109000,
+        EnrollmentCompleted_11000 = 110000,
+        EnrollmentPhase1 = 111000,
+        EnrollmentRequestDenied_11300 = 112000,
+        IMHSendEmailToPrefContactIfNotLinked = 113000,
+        LetterDocumentNotification = 114000,
+        MessageRemind = 115000,
+        MessageStatementNotificationBody = 116000,
+        NewMessageNotificationTemplateReplyToPatient = 117000,
+        NotificationOfNewMessageEmailMessage = 118000,
+        NotificationOfNewMessageHtmlBody = 119000,
+        ORANGELive_Email = 120000,
+        POLICY_ASSIGN_NOTIFY = 121000,
+        PatientAccountCreatedSysGenEmailRemoved = 122000,
+        PatientDocumentUploaded = 123000,
+        PatientEnrollmentCompleteSysGenEmailRemoved = 124000,
+        PatientLinkedPractice = 125000,
+        PatientReferralReceived = 126000,
+        PatientReferralSent = 127000,
+        Patient_Enrollment_Token_Expiration_Template = 128000,
+        Patient_Paper_Statement_Notification_To_Disable = 129000,
+        Patient_Paper_Statement_Notification_To_Enable = 130000,
+        Permanent_Lock_out_Template = 131000,
+        RECALL_MAIL = 132000,
+        ReplaceDocNotifEmailMessage = 133000,
+        RequestReceivedEmail = 134000,
+        SOL_ONLINE_PMT_MAIL = 135000,
+        SendPCBMessage = 136000,
+        TextItem243_GeneralEmailTemplate = 137000,
+        UnknownPatientPinDownOption = 138000,
+        UserNameAndPasswordGenerated_3200 = 139000
     }
 
     /// <summary>A text with &lt;%name%&gt; tokens, rendered with the values of the objects it is sent for.</summary>
@@ -45,6 +88,12 @@ namespace GalraNo.GaldaRel.Practice
 
         /// <summary>The text, with its &lt;%name%&gt; tokens.</summary>
         public string Value { get; set; }
+
+        /// <summary>The text with no values to put in.</summary>
+        public string RenderText()
+        {
+            return RenderText(Value, null);
+        }
 
         /// <summary>The text with each configuration-option parameter's token (its name) replaced by its value.</summary>
         public string RenderText(NGWebObject[] parms)
@@ -110,10 +159,25 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelPracticeWebTextCollection()
         { }
 
+        /// <summary>The text of that item in the list; null where it holds none.</summary>
+        public GaldaRelPracticeWebText this[GaldaRelPracticeWebTextItems item]
+        {
+            get { return Find(t => t.TextItem == item); }
+        }
+
         public GaldaRelPracticeWebTextCollection(ClientDatabaseConnection cdb, string nxPracticeId, GaldaRelPracticeWebTextItems item)
             : base(cdb, "SELECT * FROM practice_web_text WHERE nx_practice_id = @nx_practice_id AND text_id = @text_id AND (delete_ind = 'N' OR delete_ind IS NULL)",
                 new SmartParam("@nx_practice_id", nxPracticeId), new SmartParam("@text_id", (int)item))
         { }
+
+        /// <summary>The practice's texts of those row ids.</summary>
+        public GaldaRelPracticeWebTextCollection(ClientDatabaseConnection cdb, string nxPracticeId, string[] textIds)
+        {
+            foreach (string textId in textIds)
+                AddRange(new NGWebArrayList<GaldaRelPracticeWebText>(cdb,
+                    "SELECT * FROM practice_web_text WHERE nx_practice_id = @nx_practice_id AND row_id = @row_id AND (delete_ind = 'N' OR delete_ind IS NULL)",
+                    new SmartParam("@nx_practice_id", nxPracticeId), new SmartParam("@row_id", textId ?? string.Empty)));
+        }
     }
 
     /// <summary>
@@ -191,9 +255,120 @@ namespace GalraNo.GaldaRel.Practice
 
 namespace GalraNo.GaldaRel.PHR
 {
-    /// <summary>Personal health record documents a patient posts to the portal (table nx_phr_document).</summary>
+    /// <summary>
+    /// Personal health record documents a patient posts to the portal, and the CCDs the practice sends
+    /// for a PHR request (table nx_phr_document): the request answered, its practice, person and content.
+    /// </summary>
+    [Serializable]
     public partial class PHRDocument : NGWebObject, IDisposable
     {
+        /// <summary>The message kind the document came with (PHR_DOC, BULK_CCD, PART_CCD).</summary>
+        public string SourceType { get; set; }
+
+        /// <summary>Stores the document the portal was sent, under its own id.</summary>
+        public bool PostPhrDocument(ClientDatabaseConnection cdb)
+        {
+            return Save(cdb, null);
+        }
+
+        /// <summary>The document as XML once the characters the pattern names are taken out; null where it is not XML.</summary>
+        protected static XmlDocument CleanDocument(ref string content, string illegalCharsPattern)
+        {
+            if (!string.IsNullOrEmpty(illegalCharsPattern) && content != null)
+                content = System.Text.RegularExpressions.Regex.Replace(content, illegalCharsPattern, string.Empty);
+            XmlDocument doc = new XmlDocument();
+            doc.LoadXml(content ?? string.Empty);
+            return doc;
+        }
+
+        protected static XmlNode PatientNode(XmlDocument doc)
+        {
+            return doc.SelectSingleNode("//*[local-name()='recordTarget']/*[local-name()='patientRole']/*[local-name()='patient']");
+        }
+
+        protected static string NameParts(XmlNode patient, string part, int index)
+        {
+            XmlNodeList nodes = patient == null ? null : patient.SelectNodes("*[local-name()='name'][1]/*[local-name()='" + part + "']");
+            return nodes != null && nodes.Count > index ? nodes[index].InnerText.Trim() : string.Empty;
+        }
+
+        /// <summary>The birth date of the patient (CCD birthTime, yyyyMMdd...) as MM/dd/yyyy; empty where there is none.</summary>
+        private static string BirthDate(XmlNode patient)
+        {
+            XmlNode birth = patient == null ? null : patient.SelectSingleNode("*[local-name()='birthTime']/@value");
+            if (birth == null || birth.Value.Length < 8)
+                return string.Empty;
+            DateTime dob;
+            return DateTime.TryParseExact(birth.Value.Substring(0, 8), "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture,
+                System.Globalization.DateTimeStyles.None, out dob) ? dob.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) : string.Empty;
+        }
+
+        /// <summary>
+        /// The patient's family and first name and birth date (MM/dd/yyyy) in a CCD; false, with the
+        /// reason in error, where the document is not XML or names no patient.
+        /// </summary>
+        public static bool GetNameInPHR(ref string content, ref string lastName, ref string firstName, ref string dateOfBirth, ref string error, string illegalCharsPattern)
+        {
+            try
+            {
+                XmlNode patient = PatientNode(CleanDocument(ref content, illegalCharsPattern));
+                if (patient == null)
+                {
+                    error = "The document names no patient.";
+                    return false;
+                }
+                lastName = NameParts(patient, "family", 0);
+                firstName = NameParts(patient, "given", 0);
+                dateOfBirth = BirthDate(patient);
+                return true;
+            }
+            catch (XmlException ex)
+            {
+                error = ex.Message;
+                return false;
+            }
+        }
+
+        /// <summary>
+        /// The patient's family and first name, birth date (MM/dd/yyyy) and plan of care (the text of the
+        /// section titled Plan of Care) in a CCD; false, with the reason in ageOrError, where the
+        /// document is not XML or names no patient; else ageOrError holds the patient's age in years.
+        /// The expected names and birth date are the caller's to compare.
+        /// </summary>
+        public static bool GetNameInPHR(ref string content, string expectedLastName, string expectedFirstName, string expectedDateOfBirth,
+            ref string lastName, ref string firstName, ref string dateOfBirth, ref string planOfCare, ref string ageOrError, string illegalCharsPattern)
+        {
+            try
+            {
+                XmlDocument doc = CleanDocument(ref content, illegalCharsPattern);
+                XmlNode patient = PatientNode(doc);
+                if (patient == null)
+                {
+                    ageOrError = "The document names no patient.";
+                    return false;
+                }
+                lastName = NameParts(patient, "family", 0);
+                firstName = NameParts(patient, "given", 0);
+                dateOfBirth = BirthDate(patient);
+                XmlNode plan = doc.SelectSingleNode("//*[local-name()='section'][*[local-name()='title' and contains(translate(., 'PLANOFCRE', 'planofcre'), 'plan of care')]]/*[local-name()='text']");
+                planOfCare = plan == null ? string.Empty : plan.InnerText.Trim();
+                DateTime dob;
+                if (DateTime.TryParseExact(dateOfBirth, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, out dob))
+                {
+                    int age = DateTime.Today.Year - dob.Year;
+                    if (dob.Date > DateTime.Today.AddYears(-age))
+                        age--;
+                    ageOrError = age.ToString();
+                }
+                return true;
+            }
+            catch (XmlException ex)
+            {
+                ageOrError = ex.Message;
+                return false;
+            }
+        }
+
         /// <summary>Stores the posted record of a patient at a practice; false where the text is not XML.</summary>
         public static bool ParseAndSavePHRDocument(ClientDatabaseConnection cdb, string practiceId, string phrXml, string personId)
         {
@@ -251,5 +426,48 @@ namespace GalraNo.GaldaRel.PHR
                 }
             }
         }
+    }
+}
+
+namespace GalraNo.NextMD.PHR
+{
+    /// <summary>
+    /// The PHR document as the NextMD half of the handlers knows it: the same document, whose name
+    /// look-up gives the second given name and suffix instead of the birth date.
+    /// </summary>
+    [Serializable]
+    public class PHRDocument : GalraNo.GaldaRel.PHR.PHRDocument
+    {
+        public PHRDocument()
+        { }
+
+        public PHRDocument(string requestId, string nxPracticeId, string personId, string content)
+            : base(requestId, nxPracticeId, personId, content)
+        { }
+
+        /// <summary>
+        /// The patient's family name, first and second given names and suffix in a CCD; false where the
+        /// document is not XML or names no patient.
+        /// </summary>
+        public static new bool GetNameInPHR(ref string content, out string lastName, out string firstName, out string secondName, out string suffix, string illegalCharsPattern)
+        {
+            lastName = firstName = secondName = suffix = string.Empty;
+            try
+            {
+                XmlNode patient = PatientNode(CleanDocument(ref content, illegalCharsPattern));
+                if (patient == null)
+                    return false;
+                lastName = NameParts(patient, "family", 0);
+                firstName = NameParts(patient, "given", 0);
+                secondName = NameParts(patient, "given", 1);
+                suffix = NameParts(patient, "suffix", 0);
+                return true;
+            }
+            catch (XmlException)
+            {
+                return false;
+            }
+        }
+
     }
 }

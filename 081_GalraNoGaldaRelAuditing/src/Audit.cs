@@ -30,7 +30,12 @@ namespace GalraNo.GaldaRel.Auditing
             EHR,
             ZENDAVO,
             EPM,
-            PatientPortal
+            PatientPortal,
+            // The sources the portal's message handlers (138) write by name (ToString); GetSourceApp
+            // has no text for them. No source gives their numbers, so they take the next ones.
+            NXPP,
+            NCSWEB,
+            DB
         }
 
         #region Methods

@@ -2,7 +2,6 @@
 // marker so that the using directive resolves.
 
 namespace GalraNo.Configuration.Services { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.Audit { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Authentication { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.BusinessObjects { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.ClientSchema { internal static class NamespaceMarker { } }
@@ -37,12 +36,10 @@ namespace GalraNo.GaldaRel.REF { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Security { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Services { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Statements { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.Templates { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Util { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.ViewAccountLayer { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Core.Logging { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.EPrescribeServices.Persister { internal static class NamespaceMarker { } }
-namespace GalraNo.NextMD.Network { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Property { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Security { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Statements { internal static class NamespaceMarker { } }

@@ -19,6 +19,11 @@ namespace GalraNo.Core.Logging
         {
         }
 
+        public DurationTimer(string name, string logTarget, LogLevel level)
+            : this(name, logTarget, (int)level)
+        {
+        }
+
         public DurationTimer(string name, string logTarget, int level)
         {
             m_Name = name;

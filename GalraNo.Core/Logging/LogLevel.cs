@@ -21,7 +21,7 @@ namespace GalraNo.Core.Logging
         Error = ERR, LogError = ERR,
         Warning = WRN, Warn = WRN, LogWarning = WRN,
         Info = INF, LogInfo = INF,
-        Trace = TRC, LogTrace = TRC,
+        Trace = TRC, LogTrace = TRC, Debug = TRC, Performance = TRC,
         Protocol = PRO, LogProtocol = PRO,
         LogSQL = SQL,
         Admin = ADM, LogAlways = ADM,

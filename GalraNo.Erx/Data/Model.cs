@@ -29,6 +29,17 @@ namespace GalraNo.Erx.Data
         public string Password = string.Empty;
         public bool AuthenticateInd;
         public AppVersion AppVersion = new AppVersion();
+        /// <summary>Set where the message is a test (TestMessage 1).</summary>
+        public bool TestMessageInd;
+        /// <summary>The sender's and receiver's secondary identifications (Security).</summary>
+        public SecurityParty Sender = new SecurityParty();
+        public SecurityParty Receiver = new SecurityParty();
+    }
+
+    /// <summary>A party of a message's Security block.</summary>
+    public class SecurityParty
+    {
+        public string SecondaryIdentification = string.Empty;
     }
 
     /// <summary>One id of a party, with its qualifier.</summary>
@@ -69,6 +80,7 @@ namespace GalraNo.Erx.Data
         public enumGender Gender = enumGender._U;
         public DateTime DateOfBirth = Utility.DefaultDate();
         public Address Address = new Address();
+        public ContactNumberCollection ContactNumbers = new ContactNumberCollection();
     }
 
     public class Prescriber
@@ -77,7 +89,9 @@ namespace GalraNo.Erx.Data
         public Name Name = new Name();
         public string ClinicName = string.Empty;
         public Address Address = new Address();
-        public List<ContactNumber> ContactNumbers = new List<ContactNumber>();
+        public ContactNumberCollection ContactNumbers = new ContactNumberCollection();
+        public string Specialty = string.Empty;
+        public string SpecialtyCode = string.Empty;
     }
 
     public class Pharmacy
@@ -91,6 +105,9 @@ namespace GalraNo.Erx.Data
     public class DrugCoded
     {
         public string ProductCode = string.Empty;
+        /// <summary>The drug database's code and its qualifier.</summary>
+        public string DrugDBCode = string.Empty;
+        public string DrugDBCodeQualifier = string.Empty;
     }
 
     public class Quantity
@@ -124,10 +141,11 @@ namespace GalraNo.Erx.Data
         public DateTime LastFillDate = Utility.DefaultDate();
     }
 
-    /// <summary>The medication a pharmacy dispensed, as a refill request names it.</summary>
+    /// <summary>The medication a pharmacy dispensed, as a refill request names it, with the prescriber who wrote it.</summary>
     public class DispensedMedication : Medication
     {
         public string MedName = string.Empty;
+        public Prescriber Prescriber = new Prescriber();
     }
 
     /// <summary>The answer carried by a refill response or a fill request.</summary>
@@ -198,6 +216,8 @@ namespace GalraNo.Erx
     public class ResponseStatus
     {
         public bool Approved;
+        /// <summary>The reason code of the approval (AQ: more history to fetch).</summary>
+        public string ApprovalReasonCode = string.Empty;
     }
 
     public class EligibilityResponse
@@ -208,5 +228,49 @@ namespace GalraNo.Erx
         public string SDPI = string.Empty;
         public string OrganizationName = string.Empty;
         public ResponseStatus ResponseStatus = new ResponseStatus();
+    }
+}
+
+namespace GalraNo.Erx
+{
+    using GalraNo.Erx.Data;
+
+    /// <summary>A request for a patient's medication history, with the payer and the period asked for.</summary>
+    public class RxHistoryRequest : NewRxRequest
+    {
+        public List<BenefitsCoordination> BenefitsCoordination = new List<BenefitsCoordination>();
+    }
+
+    /// <summary>A medication history: the answer, the payer, and the medications dispensed.</summary>
+    public class RxHistoryResponse : NewRxRequest
+    {
+        public ResponseStatus ResponseStatus = new ResponseStatus();
+        public List<BenefitsCoordination> BenefitsCoordination = new List<BenefitsCoordination>();
+        public List<DispensedMedication> Medications = new List<DispensedMedication>();
+        /// <summary>A hash of the message text (tells one answer from the next).</summary>
+        public string MessageHash = string.Empty;
+    }
+}
+
+namespace GalraNo.Erx
+{
+    /// <summary>A prescriber's entry sent to or answered by the mail-order directory (LanteTo): the same shape as an enrolment request.</summary>
+    public class LanteToProviderUpdateRequest : PrescriberEnrollmentRequest
+    {
+        /// <summary>What the update asks of the directory (add or update, delete, or confirm receipt).</summary>
+        public enumBroadcastActionCode BroadcastActionCode = enumBroadcastActionCode.UpdateOrAddRequest;
+    }
+}
+
+namespace GalraNo.Erx.Data
+{
+    /// <summary>The payer of a medication history and the period it covers.</summary>
+    public class BenefitsCoordination
+    {
+        public string PayerID = string.Empty;
+        public string PayerName = string.Empty;
+        public string CardholderID = string.Empty;
+        public DateTime EffectiveDate = Utility.DefaultDate();
+        public DateTime ExpirationDate = Utility.DefaultDate();
     }
 }

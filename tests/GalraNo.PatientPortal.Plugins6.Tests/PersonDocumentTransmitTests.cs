@@ -91,7 +91,7 @@ namespace GalraNo.PatientPortal.Plugins6.Tests
             PollOnce();
 
             Assert.Equal(1, Count("SELECT COUNT(*) FROM audit_message WHERE document_id = @doc AND log_type_id = 'A7290DA7-5045-4838-ADD2-4F43984EC23E'", new SmartParam("@doc", Doc)));
-            Assert.Equal(1, Count("SELECT COUNT(*) FROM portal_message WHERE nx_practice_id = 'PLTST6-NX' AND message_type = 'COMM'"));
+            Assert.Equal(1, Count("SELECT COUNT(*) FROM portal_message WHERE nx_practice_id = 'PLTST6-NX' AND message_type = 'DOC_PUSH'"));
             Exec("DELETE FROM portal_message WHERE nx_practice_id = 'PLTST6-NX'");
         }
     }

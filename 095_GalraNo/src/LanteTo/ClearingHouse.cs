@@ -11,6 +11,16 @@ namespace GalraNo.LanteTo
     [Serializable]
     public class ClearingHouse : GaldaRel.NGWebObject
     {
+        /// <summary>
+        /// The clearing houses by their row id (RXH_CLEARINGHOUSES). No source gives the ids; they are
+        /// the ids the rows are loaded under here.
+        /// </summary>
+        public enum enumClearingHouse
+        {
+            SureScripts4010 = 1,
+            SureScripts5010 = 2
+        }
+
         private string m_Description = string.Empty;
         private string m_TestUserID = string.Empty;
         private string m_TestPassword = string.Empty;

@@ -8,7 +8,7 @@ namespace GalraNo.PatientPortal.Contract.PatientChart
     /// Interface for patient chart manager service
     /// </summary>
     [ServiceContract(Namespace = "http://www.vendor.example/PatientPortal")]
-    public interface IPatientChartManager : IService
+    public interface IPatientChartManager : IService, IDisposable
     {
         /// <summary>
         /// Gets person clinical data - Allergies, Family histories, Medications etc

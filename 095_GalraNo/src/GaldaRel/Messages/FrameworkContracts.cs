@@ -163,10 +163,16 @@ namespace GalraNo.GaldaRel.Contracts
         void Stop();
 
         string PollNow(bool ignoreNextRunTime);
+
+        /// <summary>The interface engine agents the processor shares with its message processors.</summary>
+        GalraNo.GaldaRel.Interfaces.NGRosettaProxy RosettaAgents { get; }
+
+        /// <summary>A practice management business model for one payment or update.</summary>
+        GalraNo.NextMD.Interfaces.NGBizModelProxy CreateBizModel();
     }
 
     /// <summary>A message type's processor, created by its handler for one message.</summary>
-    public interface iMessageProcessor
+    public interface iMessageProcessor : IDisposable
     {
         MessageHandlerDictionary ParentHandlerList { get; set; }
 

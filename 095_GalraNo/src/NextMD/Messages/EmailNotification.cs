@@ -21,5 +21,16 @@ namespace GalraNo.NextMD.Messages
         public string ErrorMessage { get; set; }
 
         public string MessageDate { get; set; }
+
+        /// <summary>The addresses to send to, comma separated.</summary>
+        public string EmailAddress { get; set; }
+
+        public string MessageBody { get; set; }
+
+        /// <summary>As the data layer of its queued-message handler (nothing to keep).</summary>
+        public EmailNotification(GalraNo.GaldaRel.Contracts.ISession session, GalraNo.GaldaRel.Contracts.IConfigurationProvider configProvider,
+            GalraNo.GaldaRel.Contracts.ISessionProvider sessionState)
+            : this()
+        { }
     }
 }

@@ -341,8 +341,8 @@ namespace GalraNo.NextMD.Messages
         }
 
         /// <summary>
-        /// Only version attributes add plugin entries here, so a class without them has an empty
-        /// list and CreateObject on it throws.
+        /// Version attributes add a plugin entry each; a class without them is its own entry for
+        /// every client version.
         /// </summary>
         public MessageHandler(Type t, string assemblyName, MessageHandlerDictionary parent)
         {
@@ -376,6 +376,8 @@ namespace GalraNo.NextMD.Messages
                         assemblyName, ((MessageProcessorClassVersionAttribute)attr).TypeName));
                 }
             }
+            if (this.Plugins.Count == 0)
+                this.Plugins.Add(new PluginAssemblyInfo(string.Empty, assemblyName, t.FullName));
         }
         #endregion
 

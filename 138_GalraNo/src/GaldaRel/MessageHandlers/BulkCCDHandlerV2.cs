@@ -15,7 +15,6 @@ using GalraNo.GaldaRel.GenericActiveData;
 using GalraNo.GaldaRel.Core;
 using GalraNo.Erx;
 using GalraNo.GaldaRel.Data;
-using GalraNo.GaldaRel.Audit;
 using GalraNo.PatientPortal.Proxy;
 using GalraNo.Core.Logging;
 using System.Threading.Tasks;
@@ -30,7 +29,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
     /// </summary>
     [MessageProcessorClass("BULK_CCDV2", "A008110D-5C45-4753-A286-0C88DAD7526A", "Bulk CCD V2", "Bulk CCD Generation Completed", true)]
     [MessageProcessorClassCategory(MessageProcessorProductCategory.MDMDIServer)]
-    public class BulkCCDHandlerV2 : MessageProcessorBase<PHRDocument>
+    public partial class BulkCCDHandlerV2 : MessageProcessorBase<PHRDocument>
     {
         /// <summary>
         /// Runs the base processing, posts the document, checks it against the portal person, then

@@ -12,9 +12,11 @@ using GalraNo.Core.Logging;
 namespace GalraNo.GaldaRel.MessageHandlers
 {
     /// <summary>
-    /// Registers COMM; pushed documents are filed to the patient chart.
+    /// Registers DOC_PUSH; pushed documents are filed to the patient chart. (The registration was a
+    /// copy of the secure communications handler's COMM, which made the handler assembly fail to
+    /// register; no source gives this handler's own code, so it takes a new one that its sender uses.)
     /// </summary>
-    [MessageProcessorClass("COMM",
+    [MessageProcessorClass("DOC_PUSH",
         "A008110D-5C45-4753-A286-0C88DAD7526A",
         "Threaded Communications Handler",
         "PCommunications is used to send messages to and get replies from a doctor. This communications is between Patient Portal and a Member Practice.",

@@ -23,7 +23,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
     /// </summary>
     [MessageProcessorClass("RXPRVERL", "A008110D-5C45-4753-A286-0C88DAD7526A", "Mail-Order Provider Enrollment", "Mail-Order Provider Enrollmen", true)]
     [MessageProcessorClassCategory(MessageProcessorProductCategory.eRx)]
-    public  class LanteToProviderEnrollmentHandler : GalraNo.GaldaRel.Messages.MessageProcessorBase<NGWebObject>
+    public  partial class LanteToProviderEnrollmentHandler : GalraNo.GaldaRel.Messages.MessageProcessorBase<NGWebObject>
     {
         public LanteToProviderEnrollmentHandler(ref GalraNo.GaldaRel.Messages.iQueueProcessorConfig cfg, ref GalraNo.GaldaRel.Messages.iGaldaRelMessage msg, bool isPartOfBulkMessage)
             : base(ref cfg, ref msg, isPartOfBulkMessage, "Mail-Order Provider Enrollment")

@@ -23,7 +23,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
 {
     [NDMA.MessageProcessorClassAttribute("PATIENTDOC", "A008110D-5C45-4753-A286-0C88DAD7526A", "Patient Document Upload", "Document Export to GalraNo Patient Portal", true)]
     [NDMA.MessageProcessorClassCategoryAttribute(NDMA.MessageProcessorProductCategory.GaldaRel)]
-    public sealed class PatientDocument : NDM.MessageProcessorBase<NDMD.GaldaRelPatientDocumentTransaction>
+    public sealed partial class PatientDocument : NDM.MessageProcessorBase<NDMD.GaldaRelPatientDocumentTransaction>
     {
         #region Constructors
         public PatientDocument(

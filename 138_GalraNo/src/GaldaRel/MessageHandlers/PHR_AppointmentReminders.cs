@@ -7,7 +7,6 @@ using GalraNo.GaldaRel.Practice;
 using GalraNo.GaldaRel.Appointments;
 using GalraNo.GaldaRel.Core;
 using GalraNo.GaldaRel.Guardian;
-using GalraNo.GaldaRel.Audit;
 using GalraNo.GaldaRel.CoreObjs;
 using GalraNo.GaldaRel.ComInterop;
 using GalraNo.GaldaRel.Contracts;

@@ -2,7 +2,6 @@ using System;
 using System.IO;
 using System.IO.Compression;
 using System.Text;
-using GalraNo.GaldaRel.Audit;
 using GalraNo.GaldaRel.Contracts;
 using GalraNo.GaldaRel.CoreObjs;
 using GalraNo.GaldaRel.Data;
@@ -25,7 +24,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
     /// </summary>
     [MessageProcessorClass( "STATEMENTS", "A008110D-5C45-4753-A286-0C88DAD7526A", "Patient Portal Online Statements", "Uploading of Patient Portal Statement to the web site", true )]
     [MessageProcessorClassCategory(MessageProcessorProductCategory.GaldaRelPlus)]
-    public sealed class OnlineStatements : MessageProcessorBase<GaldaRelStatement>
+    public sealed partial class OnlineStatements : MessageProcessorBase<GaldaRelStatement>
     {
         /// <summary>
         /// Runs on the client side after the base processing. The audit entry is best effort: any

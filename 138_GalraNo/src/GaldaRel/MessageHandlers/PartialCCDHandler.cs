@@ -11,7 +11,6 @@ using GalraNo.GaldaRel.Core;
 using GalraNo.Erx;
 using GalraNo.GaldaRel.Practice;
 using GalraNo.GaldaRel.Data;
-using GalraNo.GaldaRel.Audit;
 using GalraNo.GaldaRel.Attributes;
 
 namespace GalraNo.GaldaRel.MessageHandlers
@@ -22,7 +21,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
     /// </summary>
     [MessageProcessorClass("PART_CCD", "A008110D-5C45-4753-A286-0C88DAD7526A", "Partial CCD", "Partial CCD Generation Completed", true)]
     [MessageProcessorClassCategory(MessageProcessorProductCategory.MDMDIServer)]
-    public class PartialCCDHandler : MessageProcessorBase<PHRDocument>
+    public partial class PartialCCDHandler : MessageProcessorBase<PHRDocument>
     {
         protected override bool ServerMessageSpecificProcessing(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {

@@ -212,9 +212,9 @@ namespace GalraNo.GaldaRel.MessageHandlers
                 d.Id = m_ContractObject.Id;
                 d.Comments = m_ContractObject.Comments; 
 
-                if (m_ContractObject.CreateTimeStamp.HasValue)
+                if (m_ContractObject.CreateTimeStamp != DateTime.MinValue)
                 {
-                    d.DateUploaded = m_ContractObject.CreateTimeStamp.Value;  
+                    d.DateUploaded = m_ContractObject.CreateTimeStamp;  
                 }
                 else
                 {

@@ -6,7 +6,6 @@ using GalraNo.Core;
 using GalraNo.GaldaRel.REF;
 using GalraNo.GaldaRel.Practice;
 using GalraNo.GaldaRel.Core;
-using GalraNo.GaldaRel.Audit;
 using GalraNo.GaldaRel.Messages;
 using GalraNo.GaldaRel.Attributes;
 

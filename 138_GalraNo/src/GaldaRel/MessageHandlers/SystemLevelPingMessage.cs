@@ -20,7 +20,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
 
     [MessageProcessorClass("PING_SYS", "A008110D-5C45-4753-A286-0C88DAD7526A", "Ping Message", "Simple Ping message", true)]
     [MessageProcessorClassCategory(MessageProcessorProductCategory.Core)]
-    public sealed class SystemLevelPingMessage : MessageProcessorBase<CommServiceSystemLevelHeartBeat>
+    public sealed partial class SystemLevelPingMessage : MessageProcessorBase<CommServiceSystemLevelHeartBeat>
     {
         /// <summary>
         /// Default constructor for the message handler framework

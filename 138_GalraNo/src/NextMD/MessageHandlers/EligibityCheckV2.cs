@@ -29,7 +29,7 @@ namespace GalraNo.NextMD.MessageHandlers
     /// </summary>
     [MessageProcessorClassAttribute("RX270V2","A008110D-5C45-4753-A286-0C88DAD7526A","Mail-Order Eligibility Request","Eligibility Requested",true)]
 	[MessageProcessorClassCategoryAttribute(MessageProcessorProductCategory.GalraNoServices)]
-	public sealed class EligibityCheckV2 : MessageProcessorBase<NGWebObject>
+	public sealed partial class EligibityCheckV2 : MessageProcessorBase<NGWebObject>
 	{
 		#region "Public Methods"
 
@@ -1580,7 +1580,7 @@ namespace GalraNo.NextMD.MessageHandlers
                                        new SmartParam("pi_server_name", Environment.MachineName),
                                        po_unique_id);
 
-            if ((po_unique_id != null) && (po_unique_id.Value.Value != null))
+            if ((po_unique_id != null) && (po_unique_id.Value != null))
             {
                 sReturn = po_unique_id.Value + string.Empty;
                 Logger.Trace(Configuration.LogTargetName, string.Format("New Transaction ID: {0}", sReturn));

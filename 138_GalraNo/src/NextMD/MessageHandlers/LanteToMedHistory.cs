@@ -35,7 +35,7 @@ namespace GalraNo.NextMD.MessageHandlers
 	/// </summary>
 	[MessageProcessorClassCategory(MessageProcessorProductCategory.MailOrderIntegrator)]
 	[MessageProcessorClass("RXMEDHIST", "A008110D-5C45-4753-A286-0C88DAD7526A", "Mail-Order Medicaton History Request", "Eligibility Request", true)]
-	public class LanteToMedHistory:MessageProcessorBase<NGWebObject>
+	public partial class LanteToMedHistory:MessageProcessorBase<NGWebObject>
 	{
 
         #region server message operations
@@ -388,7 +388,7 @@ namespace GalraNo.NextMD.MessageHandlers
 				{
 					Trace("Connected to transport layer.");
 
-					oNextMDMessage = new NextMDMessageBase();
+					oNextMDMessage = new NextMDExportMessage();
 					oNextMDMessage.Id = System.Guid.NewGuid().ToString().ToUpper();
 					oNextMDMessage.Type = enumNextMDMessageType.LanteToIntegratorMessage.ToString();
 					oNextMDMessage.SendAttemptCount = 0;

@@ -109,13 +109,13 @@ namespace GalraNo.NextMD.MessageHandlers
                         proxyService.DBName = cdb.DBConnection.Database;
                         // practices[0] is read without a count check, so an unknown practice
                         // throws here and the outer catch returns false.
-                        proxyService.RunPHRImport(practices[0].EnterpriseId, practices[0].PracticeId, messageData, ref phrContent, ref errMsg, 600, reqContent);
+                        proxyService.RunPHRImport(practices[0].EnterpriseId, practices[0].PracticeId, messageData, out phrContent, out errMsg, 600, reqContent);
                     }
                 }
                 else
                 {
                     Logger.Trace(Configuration.LogTargetName, "Before PHR Import");
-                    this.ParentProcessor.RosettaAgents.RunPHRImport(practices[0].EnterpriseId, practices[0].PracticeId, messageData, ref phrContent, ref errMsg, 600, reqContent);
+                    this.ParentProcessor.RosettaAgents.RunPHRImport(practices[0].EnterpriseId, practices[0].PracticeId, messageData, out phrContent, out errMsg, 600, reqContent);
                 }
 
                 if (!string.IsNullOrEmpty(errMsg))

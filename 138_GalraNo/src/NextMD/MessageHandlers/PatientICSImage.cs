@@ -162,9 +162,9 @@ namespace GalraNo.NextMD.MessageHandlers
                 docItem.Id = guid;
                 docItem.Comments = m_ContractObject.Comments;
                 // A missing create time falls back to the current UTC time.
-                if (m_ContractObject.CreateTimeStamp.HasValue)
+                if (m_ContractObject.CreateTimeStamp != DateTime.MinValue)
                 {
-                    docItem.DateUploaded = m_ContractObject.CreateTimeStamp.Value;
+                    docItem.DateUploaded = m_ContractObject.CreateTimeStamp;
                 }
                 else
                 {

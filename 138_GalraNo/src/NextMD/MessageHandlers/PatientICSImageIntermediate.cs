@@ -64,7 +64,7 @@ namespace GalraNo.NextMD.MessageHandlers
                 // catch logs it, so nothing is enqueued.
                 Logger.Error(Configuration.LogTargetName, string.Format("Received MessageType: {0}, Received Message Attachments:{1}",MessageHeader.Type,MessageHeader.Attachments.Count().ToString()));
                 Logger.Error(Configuration.LogTargetName, string.Format(("Database Connection{0}"), ((object)Configuration.DSNEntry).ToString()));
-                MessageQueueEngine engine = new MessageQueueEngine((Contracts.ISession)Configuration,(Contracts.IConfigurationProvider)Configuration, (Contracts.ISessionProvider)Configuration, Contracts.MessagesQueues.MessageQueueClient);
+                MessageQueueEngine engine = new MessageQueueEngine((GaldaRel.Contracts.ISession)Configuration,(GaldaRel.Contracts.IConfigurationProvider)Configuration, (GaldaRel.Contracts.ISessionProvider)Configuration, GaldaRel.Contracts.MessagesQueues.MessageQueueClient);
                 // The type must be set before EnQueue, otherwise the message would come back to
                 // this same handler.
                 MessageHeader.Type = "ICS_IMAGE2";

@@ -56,7 +56,7 @@ namespace GalraNo.NextMD.MessageHandlers
                 // The audit context must be set before RecallSent so the entry is written under
                 // this practice's enterprise and practice. Only the first practice in the
                 // collection is used.
-                NextMD.Auditing.Audit obj_Audit = NextMD.Auditing.Audit.GetInstance();
+                GaldaRel.Auditing.Audit obj_Audit = GaldaRel.Auditing.Audit.GetInstance();
                 obj_Audit.SetContext(mgPracticesCollection[0].EnterpriseId, mgPracticesCollection[0].PracticeId, cdb.DataSourceName, cdb.NGUserName, cdb.NGPassword, cdb.ConnectionString, true, "BRILELIX", "-50", "ZENDAVO", "ZENDAVO");
 
                 //	In portal log:
@@ -248,7 +248,7 @@ namespace GalraNo.NextMD.MessageHandlers
         private void GenerateCommMessage(ClientDatabaseConnection cdb, ref NextMDPracticesCollection Practices, ref NGWebPersonCollection persons)
         {
 
-            GalraNo.NextMD.Communications.NextMDCommunication comm = new GalraNo.NextMD.Communications.NextMDCommunication();
+            GalraNo.GaldaRel.Communications.GaldaRelCommunication comm = new GalraNo.GaldaRel.Communications.GaldaRelCommunication();
 
             comm.Id = m_ContractObject.Id;
             comm.Subject = m_ContractObject.Subject;
@@ -256,16 +256,16 @@ namespace GalraNo.NextMD.MessageHandlers
             comm.HighPriority = true;
             comm.ReceivedWhen = m_ContractObject.CreateTimeStamp;
             comm.ReceivedWhenTz = m_ContractObject.CreateTimeStampTZ;
-            comm.SenderType = GalraNo.NextMD.Communications.DeliveryAddressType.Practice;
+            comm.SenderType = GalraNo.GaldaRel.Communications.DeliveryAddressType.Practice;
             comm.SenderID = "-50";
             comm.SenderName = m_ContractObject.PracticeName;
             comm.PracticeID = m_ContractObject.PracticeID;
             comm.NXPraciceID = m_ContractObject.NxPracticeId;
             comm.SenderName = m_ContractObject.PracticeName;
 
-            var p = new GalraNo.NextMD.Communications.DeliveryAddress();
+            var p = new GalraNo.GaldaRel.Communications.DeliveryAddress();
             p.AddressId = m_ContractObject.PersonID;
-            p.AddressType = GalraNo.NextMD.Communications.DeliveryAddressType.Person;
+            p.AddressType = GalraNo.GaldaRel.Communications.DeliveryAddressType.Person;
             p.CommunicationsId = m_ContractObject.Id;
 
 

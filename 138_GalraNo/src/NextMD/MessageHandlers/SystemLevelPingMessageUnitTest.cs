@@ -140,7 +140,7 @@ namespace GalraNo.NextMD.MessageHandlers
 					{
 						systemLevelHeartBeat.SiteInfo.ClientVersion = "UNKNOWN";
 					}
-                    systemLevelHeartBeat.Export(cdb, new GalraNo.NextMD.Practice.ServiceUserAccount());
+                    systemLevelHeartBeat.Export(cdb, new GalraNo.GaldaRel.Practice.ServiceUserAccount());
 				}
 
 				// This read runs after the exports in the loop above, in the same connection, so
