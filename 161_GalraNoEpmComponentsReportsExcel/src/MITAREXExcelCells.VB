@@ -104,7 +104,7 @@ Public Class MITAREXExcelCells
                 ReDim macIntTypes(Cols)
                 Dim lIndex As Integer
                 For lIndex = 0 To UBound(macIntTypes) - 1
-                    macIntTypes(lIndex) = CInt(IIf(masColumnFormats(lIndex) = "@", 2, 1))
+                    macIntTypes(lIndex) = CInt(IIf(masColumnFormats(lIndex + 1) = "@", 2, 1))
                 Next
                 ColumnDataTypes = VB6.CopyArray(macIntTypes)
             Finally
