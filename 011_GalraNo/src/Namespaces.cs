@@ -24,7 +24,6 @@ namespace GalraNo.GaldaRel.Managers.ContextObjects.Web { internal static class N
 namespace GalraNo.GaldaRel.Managers.DataAccess { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Managers.DataInterface { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Managers.Web { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.MessageBox { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Middleware { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Models.EPMXG.Models.Internal { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Models.Managers { internal static class NamespaceMarker { } }
@@ -33,7 +32,6 @@ namespace GalraNo.GaldaRel.NPI { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Privileges { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.ProviderServices { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.ReportEngine { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.Resources { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.ResourcesLocalization { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Security { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Sessions { internal static class NamespaceMarker { } }
@@ -48,11 +46,6 @@ namespace GalraNo.GaldaRel.UI.Extensions { internal static class NamespaceMarker
 namespace GalraNo.GaldaRel.UI.Memos { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.UI.Printing.UI { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.UI.Printing.UI.Resources { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.UI.Resources { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.UI.Resources.Assets.EMR { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.UI.Resources.EMR { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.UI.Resources.PEM { internal static class NamespaceMarker { } }
-namespace GalraNo.GaldaRel.UI.UI { internal static class NamespaceMarker { } }
 namespace GalraNo.GaldaRel.Utility { internal static class NamespaceMarker { } }
 namespace GalraNo.Grid { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Audit { internal static class NamespaceMarker { } }
@@ -71,7 +64,6 @@ namespace GalraNo.NextMD.Objects { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Services { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.Statements { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.UI.BusinessRules { internal static class NamespaceMarker { } }
-namespace GalraNo.NextMD.UI.Properties { internal static class NamespaceMarker { } }
 namespace GalraNo.NextMD.UI.UserControls { internal static class NamespaceMarker { } }
 namespace GalraNo.Security { internal static class NamespaceMarker { } }
 namespace GalraNo.UI { internal static class NamespaceMarker { } }

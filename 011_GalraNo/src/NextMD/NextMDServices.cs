@@ -1030,7 +1030,7 @@ namespace GalraNo.NextMD
                         {
                             // One audit entry is written per member template; audit failures are
                             // ignored so they do not stop the remaining entries.
-                            GalraNo.NextMD.Auditing.Audit.GetInstance().TemplateSetAssigned(m.EMRTemplateId, set.Id, set.Name);
+                            GalraNo.GaldaRel.Auditing.Audit.GetInstance().TemplateSetAssigned(m.EMRTemplateId, set.Id, set.Name);
                         }
                         catch
                         {
@@ -1318,7 +1318,7 @@ namespace GalraNo.NextMD
                 f.NextMDServices = this;
                 f.OpenInScheduledMode = isScheduledMsgMode;
                 ShowForm(f);
-                f.Source = sourceName;
+                f.SourceName = sourceName;
                 f.AddReportResultSet(reportName, reportResult);
             }
         }
@@ -1346,7 +1346,7 @@ namespace GalraNo.NextMD
             {
                 frmCommunications f = context.CreateInstance<frmCommunications>();
                 f.NextMDServices = this;
-                f.IncludeActiveNextMDPatient = true;
+                f.IncludeActiveGaldaRelPatient = true;
                 ShowForm(f);
             }
         }
@@ -1361,7 +1361,7 @@ namespace GalraNo.NextMD
                 f.ReadMessage(message.Id);
                 f.DoReply = true;
                 f.NextMDServices = this;
-                f.IncludeActiveNextMDPatient = true;
+                f.IncludeActiveGaldaRelPatient = true;
                 ShowForm(f);
             }
         }
@@ -1655,11 +1655,11 @@ namespace GalraNo.NextMD
                 {
                     if (locked)
                     {
-                        GalraNo.NextMD.Auditing.Audit.GetInstance().AcountLockedByPractice(persons[0].Id, persons[0].FullNameLastNameFirst);
+                        GalraNo.GaldaRel.Auditing.Audit.GetInstance().AcountLockedByPractice(persons[0].Id, persons[0].FullNameLastNameFirst);
                     }
                     else
                     {
-                        GalraNo.NextMD.Auditing.Audit.GetInstance().AccountUnlockedByPractice(persons[0].Id, persons[0].FullNameLastNameFirst);
+                        GalraNo.GaldaRel.Auditing.Audit.GetInstance().AccountUnlockedByPractice(persons[0].Id, persons[0].FullNameLastNameFirst);
                     }
                 }
                 catch

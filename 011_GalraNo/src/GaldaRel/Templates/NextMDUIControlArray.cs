@@ -169,6 +169,12 @@ namespace GalraNo.GaldaRel.Templates
             set { m_Field = value; }
         }
 
+        /// <summary>The table name of the field, by which triggers name their targets.</summary>
+        public string TableName
+        {
+            get { return Field.TableName; }
+        }
+
         /// <summary>
         /// Sets name, visibility, tab order, position and font from the field.
         /// </summary>

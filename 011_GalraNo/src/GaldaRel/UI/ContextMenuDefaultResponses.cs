@@ -94,7 +94,7 @@ namespace GalraNo.GaldaRel.UI
                             person.EmailAddresses == null ||
                             person.PhoneNumbers == null)
                         {
-                            using (GalraNo.GaldaRel.Data.ClientDatabaseConnection cdc = new GalraNo.GaldaRel.Data.ClientDatabaseConnection())
+                            using (GalraNo.NextMD.Data.ClientDatabaseConnection cdc = new GalraNo.NextMD.Data.ClientDatabaseConnection())
                             {
                                 person.LoadChildren(cdc);
                             }

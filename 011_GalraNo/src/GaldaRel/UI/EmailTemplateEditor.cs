@@ -255,9 +255,9 @@ namespace GalraNo.GaldaRel.UI
             }
         }
 
-        private static GalraNo.GaldaRel.Guardian.NGWebEnrollment SampleEnrollment()
+        private static GalraNo.GaldaRel.Practice.NGWebEnrollment SampleEnrollment()
         {
-            GalraNo.GaldaRel.Guardian.NGWebEnrollment enr = new GalraNo.GaldaRel.Guardian.NGWebEnrollment();
+            GalraNo.GaldaRel.Practice.NGWebEnrollment enr = new GalraNo.GaldaRel.Practice.NGWebEnrollment();
             enr.EnrollmentToken = "123-45-678";
             return enr;
         }

@@ -101,7 +101,7 @@ namespace GalraNo.GaldaRel.UI
             // source would keep a reference to a closed form.
             GaldaRelEvents.NewApptRequest.Subscribe(NewAppointmentRequest);
 
-            if (this.GaldaRelServices.HostApplication == GalraNo.GaldaRel.GaldaRelServices.HostApplicationType.EPM)
+            if (this.GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM)
             {
                 m_btnAddToDoTask.Visible = false;
             }

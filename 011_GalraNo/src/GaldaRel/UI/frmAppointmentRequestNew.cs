@@ -151,7 +151,7 @@ namespace GalraNo.GaldaRel.UI
             // event would keep holding a reference to the closed form.
             GaldaRelEvents.NewApptRequest.Subscribe(NewAppointmentRequest);
             // The to-do task button is hidden when the host application is EPM.
-            if (this.GaldaRelServices.HostApplication == GalraNo.GaldaRel.GaldaRelServices.HostApplicationType.EPM)
+            if (this.GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM)
                 this.m_btnAddToDoTask.Visible = false;
         }
 

@@ -127,7 +127,7 @@ namespace GalraNo.GaldaRel.UI
             GaldaRelEvents.NewApptRequest.Subscribe(CancelledAppointmentNotification);
 
             // if we are in ePM then dont show the add to do buttons - IPM-4733
-            if (GaldaRelServices.HostApplication == GalraNo.GaldaRel.GaldaRelServices.HostApplicationType.EPM)
+            if (GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM)
             {
                 // The task button is hidden only when the host is ePM; every other host keeps it
                 // visible.

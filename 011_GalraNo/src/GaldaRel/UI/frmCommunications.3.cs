@@ -716,8 +716,8 @@ namespace GalraNo.GaldaRel.UI
       m_Message.ExtractPersonAuditData( ref ptExternalId, ref ptLocId );
 
       //create a new audit
-      string fwdSourceApp = this.GaldaRelServices.HostApplication == GalraNo.GaldaRel.GaldaRelServices.HostApplicationType.EPM ? Audit.GetSourceApp( Audit.SourceApp.SCHEDULING ) : Audit.GetSourceApp( Audit.SourceApp.CLINICAL );
-      GalraNo.GaldaRel.Auditing.Audit comAudit = Audit.GetInstance();
+      string fwdSourceApp = this.GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM ? Audit.GetSourceApp( Audit.SourceApp.SCHEDULING ) : Audit.GetSourceApp( Audit.SourceApp.CLINICAL );
+      GalraNo.GaldaRel.Auditing.Audit comAudit = GalraNo.GaldaRel.Auditing.Audit.GetInstance();
       comAudit.MessageForwarded( m_Message.Id, ptExternalId, ptLocId, fwdSourceApp, fwdSourceApp );
       //remove access to attachment button from forwarded messages.
       DisableAttachmentsButton();

@@ -922,7 +922,7 @@ namespace GalraNo.GaldaRel.UI
 
 			
 
-			if (GaldaRelServices.HostApplication != GaldaRelServices.HostApplicationType.EPM)
+			if (GaldaRelServices.HostApplication != GalraNo.NextMD.NextMDServices.HostApplicationType.EPM)
 			{
 				contextMenuAddToChart.Items.Add(m_NewEncLocked);
 				contextMenuAddToChart.Items.Add(m_NewEncUnlocked);
@@ -930,7 +930,7 @@ namespace GalraNo.GaldaRel.UI
 			}
 
 
-			if (GaldaRelServices.HostApplication == GaldaRelServices.HostApplicationType.EPM)
+			if (GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM)
 			{
 				m_mnuAddToChart.ShowNewEncLocked = false;
 				m_mnuAddToChart.ShowNewEncUnlocked = false;

@@ -143,7 +143,7 @@ namespace GalraNo.GaldaRel.UI
                     // the close.
                     try
                     {
-                        Audit.GetInstance().TemplateSetAssigned(template.Id, template.Id, template.Name);
+                        GalraNo.GaldaRel.Auditing.Audit.GetInstance().TemplateSetAssigned(template.Id, template.Id, template.Name);
                     }
                     catch { }
                 }

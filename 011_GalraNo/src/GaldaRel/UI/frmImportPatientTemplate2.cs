@@ -13,10 +13,6 @@ using GalraNo.GaldaRel.Core;
 using GalraNo.GaldaRel.UI.Memos;
 using GalraNo.GaldaRel.UI.Printing.UI;
 using GalraNo.GaldaRel.UI.Printing.UI.Resources;
-using GalraNo.GaldaRel.UI.Resources;
-using GalraNo.GaldaRel.UI.Resources.Assets.EMR;
-using GalraNo.GaldaRel.UI.Resources.EMR;
-using GalraNo.GaldaRel.UI.Resources.PEM;
 using GalraNo.GaldaRel.Managers;
 using GalraNo.GaldaRel.Data;
 using GalraNo.GaldaRel.Templates;
@@ -24,7 +20,6 @@ using GalraNo.GaldaRel.Guardian;
 using GalraNo.GaldaRel.Practice;
 using GalraNo.GaldaRel.Models;
 using GalraNo.GaldaRel.ResourcesLocalization;
-using GalraNo.GaldaRel.UI.UI;
 
 namespace GalraNo.GaldaRel.UI
 {
@@ -488,7 +483,7 @@ namespace GalraNo.GaldaRel.UI
             Cursor = Cursors.WaitCursor;
             try
             {
-                using (GalraNo.GaldaRel.Data.ClientDatabaseConnection cdb = new ClientDatabaseConnection())
+                using (GalraNo.NextMD.Data.ClientDatabaseConnection cdb = new ClientDatabaseConnection())
                 {
                     if (string.IsNullOrEmpty(Session.EmrImagesDirectory))
                     {
@@ -784,7 +779,7 @@ namespace GalraNo.GaldaRel.UI
                                 // transaction before Complete.
                                 try
                                 {
-                                    string SourceApp = GaldaRelServices.HostApplication == GaldaRel.GaldaRelServices.HostApplicationType.EPM ? Auditing.Audit.GetSourceApp(Auditing.Audit.SourceApp.Document) : Auditing.Audit.GetSourceApp(Auditing.Audit.SourceApp.ClinicalRecord);
+                                    string SourceApp = GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM ? Auditing.Audit.GetSourceApp(Auditing.Audit.SourceApp.Document) : Auditing.Audit.GetSourceApp(Auditing.Audit.SourceApp.ClinicalRecord);
                                     Auditing.Audit.GetInstance().CompletedTemplateImported(listViewItemData.Template.EMRTemplateId, 
                                                                                            listViewItemData.Template.EMRTemplateName, 
                                                                                            SourceApp);
@@ -817,7 +812,7 @@ namespace GalraNo.GaldaRel.UI
 
                     try
                     {
-                        string appType = GaldaRelServices.HostApplication == GaldaRel.GaldaRelServices.HostApplicationType.EPM ? Auditing.Audit.GetSourceApp(Auditing.Audit.SourceApp.Document) : Auditing.Audit.GetSourceApp(Auditing.Audit.SourceApp.ClinicalRecord);
+                        string appType = GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM ? Auditing.Audit.GetSourceApp(Auditing.Audit.SourceApp.Document) : Auditing.Audit.GetSourceApp(Auditing.Audit.SourceApp.ClinicalRecord);
                         Auditing.Audit.GetInstance().CompletedTemplateImported(m_Assignment.Id, m_Assignment.TemplateSetName, appType);
                     }
                     catch { }

@@ -1233,7 +1233,7 @@ catch (Exception ex)
                                         if (m_Data.CurrentPatientMeds.ContainsKey(item))
                                         {
                                             PatientMedication med = m_Data.CurrentPatientMeds[item];
-                                            Audit.GetInstance().MedicationRenewalRequestResponded (med.Id, m_Data.Patient.PersonId, m_Data.Patient.BuildNameString(), med.BuildFullNameString());
+                                            GalraNo.GaldaRel.Auditing.Audit.GetInstance().MedicationRenewalRequestResponded (med.Id, m_Data.Patient.PersonId, m_Data.Patient.BuildNameString(), med.BuildFullNameString());
                                         }
                                     }
                                 }

@@ -13,7 +13,6 @@ using GalraNo.GaldaRel.Data;
 using GalraNo.GaldaRel.Managers;
 using GalraNo.GaldaRel.Models;
 using GalraNo.GaldaRel.Practice;
-using GalraNo.GaldaRel.Resources;
 using GalraNo.GaldaRel.UI.Common;
 using GalraNo.Core.ExceptionHandling;
 using GalraNo.Util;

@@ -1091,7 +1091,7 @@ namespace GalraNo.GaldaRel.UI
 			set
 			{
 				m_Model.Category = value;
-				using (GalraNo.GaldaRel.Data.ClientDatabaseConnection dbConnection = new GalraNo.GaldaRel.Data.ClientDatabaseConnection())
+				using (GalraNo.NextMD.Data.ClientDatabaseConnection dbConnection = new GalraNo.NextMD.Data.ClientDatabaseConnection())
 				{
 					GalraNo.GaldaRel.Communications.MessageCategoryCollection category = new GalraNo.GaldaRel.Communications.MessageCategoryCollection(dbConnection, this.Category);
 					// Assumes the category lookup returns at least one row. An empty result throws

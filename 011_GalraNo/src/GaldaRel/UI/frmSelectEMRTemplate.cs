@@ -324,7 +324,7 @@ namespace GalraNo.GaldaRel.UI
                         nodeRootEHRSet.Remove();
                     }
 
-                } // using(GalraNo.GaldaRel.Data.ClientDatabaseConnection db = new GalraNo.GaldaRel.Data.ClientDatabaseConnection())
+                } // using(GalraNo.NextMD.Data.ClientDatabaseConnection db = new GalraNo.NextMD.Data.ClientDatabaseConnection())
             }
             catch (System.Exception ex)
             {

@@ -190,7 +190,7 @@ namespace GalraNo.GaldaRel.UI
 				if ( m_Tabs.TabPages.Contains( m_tpIMHForms ) )
 				{
 					GaldaRelSessionGlobals session = ( GaldaRelSessionGlobals )GetService( typeof( GaldaRelSessionGlobals ) );
-					using ( GalraNo.GaldaRel.Data.ClientDatabaseConnection cnClient = new GalraNo.GaldaRel.Data.ClientDatabaseConnection() )
+					using ( GalraNo.NextMD.Data.ClientDatabaseConnection cnClient = new GalraNo.NextMD.Data.ClientDatabaseConnection() )
 					{
 						// Builds a complaint from whatever SelectedId holds, which starts at -1
 						// when nothing has been chosen, and opens a database connection on every
@@ -273,7 +273,7 @@ namespace GalraNo.GaldaRel.UI
 			return rtn;
 		}
 
-		private void ocxSelectUserDocuments1_onICSImageSelected( Contracts.IICSImage img )
+		private void ocxSelectUserDocuments1_onICSImageSelected( GalraNo.GaldaRel.Documents.IICSImage img )
 		{
 			// Raised with no null check, so a selection throws if no handler is subscribed to
 			// OnICSImageSelected.

@@ -9,30 +9,30 @@ namespace GalraNo.GaldaRel.UI
 	/// </summary>
 	internal class ocxNothingSelected : UserControl, ISupportInitialize
 	{
-		private readonly Label m_lblHeader;
-		private readonly Label m_lblInstructions;
+		internal readonly Label lblHeader;
+		internal readonly Label lblText;
 
 		public ocxNothingSelected()
 		{
-			m_lblInstructions = new Label { Dock = DockStyle.Fill, Padding = new Padding(8) };
-			m_lblHeader = new Label { Dock = DockStyle.Top, Height = 28, Padding = new Padding(8, 8, 8, 0) };
-			m_lblHeader.Font = new Font(Font, FontStyle.Bold);
-			Controls.Add(m_lblInstructions);
-			Controls.Add(m_lblHeader);
+			lblText = new Label { Dock = DockStyle.Fill, Padding = new Padding(8) };
+			lblHeader = new Label { Dock = DockStyle.Top, Height = 28, Padding = new Padding(8, 8, 8, 0) };
+			lblHeader.Font = new Font(Font, FontStyle.Bold);
+			Controls.Add(lblText);
+			Controls.Add(lblHeader);
 		}
 
 		/// <summary>The header over the instructions.</summary>
 		public string HeaderLabel
 		{
-			get { return m_lblHeader.Text; }
-			set { m_lblHeader.Text = value; }
+			get { return lblHeader.Text; }
+			set { lblHeader.Text = value; }
 		}
 
 		/// <summary>What the user can do to fill the area.</summary>
 		public string InstructionsText
 		{
-			get { return m_lblInstructions.Text; }
-			set { m_lblInstructions.Text = value; }
+			get { return lblText.Text; }
+			set { lblText.Text = value; }
 		}
 
 		/// <summary>Set by the designer; the control keeps it.</summary>

@@ -1074,7 +1074,7 @@ namespace GalraNo.GaldaRel.UI
 
 				if (this.m_DataModel.CurrentPractice.WebTexts == null)
 				{
-					using (GalraNo.GaldaRel.Data.ClientDatabaseConnection conn = new GalraNo.GaldaRel.Data.ClientDatabaseConnection())
+					using (GalraNo.NextMD.Data.ClientDatabaseConnection conn = new GalraNo.NextMD.Data.ClientDatabaseConnection())
 					{
 						this.m_DataModel.CurrentPractice.LoadWebTexts(conn);
 						this.m_DataModel.CurrentPractice.WebTexts.LoadDefaults(((NGWebObject)this.m_DataModel.CurrentPractice).Id);
@@ -1083,7 +1083,7 @@ namespace GalraNo.GaldaRel.UI
 
 				if (this.m_DataModel.CurrentPractice.WebTexts.Count < 5)
 				{
-					using (GalraNo.GaldaRel.Data.ClientDatabaseConnection _conn1 = new GalraNo.GaldaRel.Data.ClientDatabaseConnection())
+					using (GalraNo.NextMD.Data.ClientDatabaseConnection _conn1 = new GalraNo.NextMD.Data.ClientDatabaseConnection())
 					{
 						this.m_DataModel.CurrentPractice.LoadWebTexts(_conn1);
 						this.m_DataModel.CurrentPractice.WebTexts.LoadDefaults(((NGWebObject)this.m_DataModel.CurrentPractice).Id);
@@ -1198,7 +1198,7 @@ namespace GalraNo.GaldaRel.UI
 		private System.Windows.Forms.GroupBox pnlPreference;
 		private System.Windows.Forms.CheckBox chkAlwaysChartToOrigEncounter;
 		private System.Windows.Forms.GroupBox pnlNameAddress;
-		private Custom_Controls.Statements.ocxPracticePaymenProviderConfig ocxPracticePaymenProviderConfig1;
+		private GalraNo.NextMD.UI.Custom_Controls.Statements.ocxPracticePaymenProviderConfig ocxPracticePaymenProviderConfig1;
 		private System.Windows.Forms.GroupBox pnlPatientPortalPreference;
 		private System.Windows.Forms.CheckBox chkPatientPortalEnabled;
 		private System.Windows.Forms.Label label1;
@@ -1252,7 +1252,7 @@ namespace GalraNo.GaldaRel.UI
 			this.m_cboDisclaimersAndMsgs = new System.Windows.Forms.ComboBox();
 			this.m_txtText = new System.Windows.Forms.TextBox();
 			this.m_TabPage4 = new System.Windows.Forms.TabPage();
-			this.ocxPracticePaymenProviderConfig1 = new GalraNo.GaldaRel.UI.Custom_Controls.Statements.ocxPracticePaymenProviderConfig();
+			this.ocxPracticePaymenProviderConfig1 = new GalraNo.NextMD.UI.Custom_Controls.Statements.ocxPracticePaymenProviderConfig();
 			this.m_TabPage5 = new System.Windows.Forms.TabPage();
 			this.m_cboPHRExtSys = new System.Windows.Forms.ComboBox();
 			this.m_lblPHRExtSys = new System.Windows.Forms.Label();

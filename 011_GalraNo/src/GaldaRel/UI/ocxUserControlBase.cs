@@ -10,7 +10,7 @@ namespace GalraNo.GaldaRel.UI
 	/// Base of the portal's user controls: the session, the control's strings loaded when it loads, and
 	/// a grid's layout (column order, widths, sort) kept per user, screen and control.
 	/// </summary>
-	public class ocxUserControlBase : UserControl, IServiceConsumer, IServiceProvider
+	public class ocxUserControlBase : UserControl, IServiceConsumer, IServiceProvider, ISupportInitialize
 	{
 		private IServiceProvider m_ServiceProvider;
 
@@ -117,6 +117,33 @@ namespace GalraNo.GaldaRel.UI
 					grid.Columns[i].Width = value;
 
 			SetGridSorting(grid, item.SortColumn);
+		}
+
+		/// <summary>The designer brackets the setting up of a control by these; the controls need nothing done.</summary>
+		public virtual void BeginInit() { }
+
+		public virtual void EndInit() { }
+
+		/// <summary>The portal services the host gave the control (null where it gave none).</summary>
+		protected INextMDServices GaldaRelServices
+		{
+			get { return GetService(typeof(INextMDServices)) as INextMDServices; }
+		}
+
+		/// <summary>
+		/// Sets a text box's MaxLength from the MaxLength attribute of the property it edits; a property without
+		/// one leaves the text box as it is.
+		/// </summary>
+		protected void SetTextBoxMaxLength(TextBox textBox, object dataObject, string propertyName)
+		{
+			if (dataObject == null)
+				return;
+			System.Reflection.PropertyInfo property = dataObject.GetType().GetProperty(propertyName);
+			if (property == null)
+				return;
+			object[] attributes = property.GetCustomAttributes(typeof(GalraNo.GaldaRel.Attributes.MaxLengthAttribute), true);
+			if (attributes.Length > 0)
+				textBox.MaxLength = ((GalraNo.GaldaRel.Attributes.MaxLengthAttribute)attributes[0]).Length;
 		}
 	}
 }

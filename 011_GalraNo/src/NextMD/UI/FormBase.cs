@@ -472,6 +472,13 @@ namespace GalraNo.NextMD.UI
                 m_NextMDServices = value;
             }
         }
+
+        /// <summary>The same services under the name the GaldaRel half's forms use.</summary>
+        public INextMDServices GaldaRelServices
+        {
+            get { return m_NextMDServices; }
+            set { m_NextMDServices = value; }
+        }
         #endregion
 
         /// <summary>

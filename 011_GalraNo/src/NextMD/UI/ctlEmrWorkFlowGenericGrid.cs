@@ -55,7 +55,7 @@ namespace GalraNo.NextMD.UI
             }
         }
 
-        public void PopulateControlWithData(MessageCategories currentCategory, Communications.UserRoutingRule rule, string nxPracticeId)
+        public void PopulateControlWithData(MessageCategories currentCategory, UserRoutingRule rule, string nxPracticeId)
         {
             try
             {
@@ -66,11 +66,11 @@ namespace GalraNo.NextMD.UI
             }
             catch (Exception ex)
             {
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 
-        public void PopulateControlWithData(MessageCategories currentCategory, Communications.UserRoutingRulesCollection rules, string nxPracticeId)
+        public void PopulateControlWithData(MessageCategories currentCategory, UserRoutingRulesCollection rules, string nxPracticeId)
         {
             try
             {
@@ -81,11 +81,11 @@ namespace GalraNo.NextMD.UI
             }
             catch (Exception ex)
             {
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 
-        public void PopulateControlWithData(Data.ClientDatabaseConnection cdb, MessageCategories currentCategory, Communications.UserRoutingRulesCollection rules, string nxPracticeId)
+        public void PopulateControlWithData(Data.ClientDatabaseConnection cdb, MessageCategories currentCategory, UserRoutingRulesCollection rules, string nxPracticeId)
         {
             try
             {
@@ -98,7 +98,7 @@ namespace GalraNo.NextMD.UI
                 switch (currentCategory)
                 {
                     case MessageCategories.myQueue:
-                        m_Data = new Templates.NextMDTemplateAssignmentCollection(cdb, nxPracticeId, Session.CurrentUser.Id, rules);
+                        m_Data = new NextMDTemplateAssignmentCollection(cdb, nxPracticeId, Session.CurrentUser.Id, rules);
                         break;
                 }
 
@@ -146,7 +146,7 @@ namespace GalraNo.NextMD.UI
             catch (Exception ex)
             {
                 lblNoItems.Text = UtilityFunctions.RecursiveExceptionMessage(ex );
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
             finally
             {
@@ -154,7 +154,7 @@ namespace GalraNo.NextMD.UI
             }
         }
         
-        public void PopulateControlWithData(Data.ClientDatabaseConnection cdb, MessageCategories currentCategory, Communications.UserRoutingRule rule, string nxPracticeId)
+        public void PopulateControlWithData(Data.ClientDatabaseConnection cdb, MessageCategories currentCategory, UserRoutingRule rule, string nxPracticeId)
         {
             try
             {
@@ -164,17 +164,17 @@ namespace GalraNo.NextMD.UI
                 switch (currentCategory)
                 {
                     case MessageCategories.myQueue:
-                        m_Data = new Templates.NextMDTemplateAssignmentCollection(cdb, nxPracticeId, new NextMDTemplateState[] { NextMDTemplateState.eReviewedOnPaper }, rule);
+                        m_Data = new NextMDTemplateAssignmentCollection(cdb, nxPracticeId, new NextMDTemplateState[] { NextMDTemplateState.eReviewedOnPaper }, rule);
                         // In this overload the settings are recalled before the DataSource is
                         // bound. The sort is applied to m_Data itself, so it still affects the
                         // rows once they are bound.
                         RecallGridSettings();
                         break;
                     case  MessageCategories.Appointments:
-                        m_Data = GalraNo.NextMD.Appointments.NextMDAppointmentRequestCollection.GetByOnlineIdentity(cdb, nxPracticeId, rule.OnlineIdentityId, new [] { GalraNo.NextMD.Appointments.AppointmentStatuses.New, GalraNo.NextMD.Appointments.AppointmentStatuses.Grouped });
+                        m_Data = NextMDAppointmentRequestCollection.GetByOnlineIdentity(cdb, nxPracticeId, rule.OnlineIdentityId, new [] { GalraNo.GaldaRel.Appointments.AppointmentStatuses.New, GalraNo.GaldaRel.Appointments.AppointmentStatuses.Grouped });
                         break;
                     case MessageCategories.Inbox:
-                        m_Data = GalraNo.NextMD.Communications.NextMDCommunicationsCollection.GetByRecipient(cdb, nxPracticeId, rule.OnlineIdentityId, GalraNo.NextMD.Communications.DeliveryAddressType.Inbox, true, true, DateTime.MinValue);
+                        m_Data = NextMDCommunicationsCollection.GetByRecipient(cdb, nxPracticeId, rule.OnlineIdentityId, DeliveryAddressType.Inbox, true, true, DateTime.MinValue);
                         break;
                 }
 
@@ -187,10 +187,10 @@ namespace GalraNo.NextMD.UI
                         itemsExist = (m_Data as NextMDTemplateAssignmentCollection).Count != 0;
                         break;
                     case MessageCategories.Appointments:
-                        itemsExist = (m_Data as GalraNo.NextMD.Appointments.NextMDAppointmentRequestCollection).Count != 0;
+                        itemsExist = (m_Data as NextMDAppointmentRequestCollection).Count != 0;
                         break;
                     case MessageCategories.Inbox:
-                        itemsExist = (m_Data as GalraNo.NextMD.Communications.NextMDCommunicationsCollection).Count != 0;
+                        itemsExist = (m_Data as NextMDCommunicationsCollection).Count != 0;
                         break;
                 }
 
@@ -225,7 +225,7 @@ namespace GalraNo.NextMD.UI
             catch (Exception ex)
             {
                 lblNoItems.Text = UtilityFunctions.RecursiveExceptionMessage(ex);
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
             finally
             {
@@ -277,7 +277,7 @@ namespace GalraNo.NextMD.UI
             }
             catch (Exception ex)
             {
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 
@@ -306,8 +306,8 @@ namespace GalraNo.NextMD.UI
             }
             catch (Exception ex)
             {
-                Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 
@@ -336,8 +336,8 @@ namespace GalraNo.NextMD.UI
                 // On failure, listeners are told that nothing is selected, so they do not keep
                 // showing a previous patient.
                 NextMDServices.FireInboxItemSelected(string.Empty, null);
-                Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 
@@ -371,7 +371,7 @@ namespace GalraNo.NextMD.UI
             }
             catch (Exception ex)
             {
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 
@@ -458,8 +458,8 @@ namespace GalraNo.NextMD.UI
             }
             catch (Exception ex)
             {
-                Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 
@@ -611,8 +611,8 @@ namespace GalraNo.NextMD.UI
             catch (Exception ex)
             {
                 NextMDServices.FireInboxItemSelected(string.Empty, null);
-                Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 
@@ -682,8 +682,8 @@ namespace GalraNo.NextMD.UI
             }
             catch (Exception ex)
             {
-                Core.ExceptionHandling.ExceptionHandler.ShowGUI = true;
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = true;
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 
@@ -723,8 +723,8 @@ namespace GalraNo.NextMD.UI
             }
             catch (Exception ex)
             {
-                Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
-                Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
             }
         }
 

@@ -1,4 +1,4 @@
-namespace GalraNo.NextMD.UI
+namespace GalraNo.GaldaRel.UI
 {
     partial class frmCommunications : FormBase
     {
@@ -119,7 +119,7 @@ namespace GalraNo.NextMD.UI
             this.m_btnPriority = new System.Windows.Forms.ToolStripButton();
             this.m_btnMarkAsCompleted = new System.Windows.Forms.ToolStripButton();
             this.m_dlgFileAttachment = new System.Windows.Forms.OpenFileDialog();
-            this.m_Config = new GalraNo.NextMD.UI.NextMDConfig();
+            this.m_Config = new NextMDConfig();
             this.m_SchdlMessage = new System.Windows.Forms.Label();
             this.m_btnSchedule = new System.Windows.Forms.ToolStripButton();
             this.Tabs.SuspendLayout();
@@ -238,7 +238,7 @@ namespace GalraNo.NextMD.UI
             resources.ApplyResources(this.m_richTextEditor, "m_richTextEditor");
             this.m_richTextEditor.AutoAddNewLine = false;
             this.m_richTextEditor.ContextMenuStrip = this.contextMenuDefaultResponses1;
-            this.m_richTextEditor.CurrentCategory = GalraNo.NextMD.Practice.DefaultResponseCategory.enNotes;
+            this.m_richTextEditor.CurrentCategory = GalraNo.GaldaRel.Practice.DefaultResponseCategory.enNotes;
             this.m_richTextEditor.InitialDockingState = RichTextEditor.DockedLocation.enFloatLeft;
             this.m_richTextEditor.MaxLength = 2147483647;
             this.m_richTextEditor.Name = "m_richTextEditor";

@@ -13,7 +13,7 @@ using GalraNo.NextMD.Interop;
 using GalraNo.NextMD.Core;
 using GalraNo.Core.ExceptionHandling;
 
-namespace GalraNo.NextMD.UI
+namespace GalraNo.GaldaRel.UI
 {
 	internal partial class frmCommunications : GalraNo.NextMD.UI.FormBase
 	{
@@ -24,7 +24,7 @@ namespace GalraNo.NextMD.UI
 			string pid = string.Empty;
 
 			// check if sender id is a patient
-			if (m_Message.SenderType == GalraNo.NextMD.Communications.DeliveryAddressType.Patient)
+			if (m_Message.SenderType == DeliveryAddressType.Patient)
 			{
 				pid = m_Message.SenderID;
 			}
@@ -47,7 +47,7 @@ namespace GalraNo.NextMD.UI
 			this.m_btnOpenChart.Enabled = !string.IsNullOrEmpty(this.FindPatientInDelList());
 
 			// enable button if sender is a patient
-			this.m_btnOpenChart.Enabled |= (m_Message.SenderType == GalraNo.NextMD.Communications.DeliveryAddressType.Patient);
+			this.m_btnOpenChart.Enabled |= (m_Message.SenderType == DeliveryAddressType.Patient);
 
 			// The notification panel stays enabled while a patient is the sender or is in the
 			// delivery list, or while a report list is a recipient. Otherwise the unread
@@ -95,8 +95,8 @@ namespace GalraNo.NextMD.UI
 				using (GalraNo.NextMD.Data.ClientDatabaseConnection cdb = new GalraNo.NextMD.Data.ClientDatabaseConnection() )
 				{
 					// first try only deleting the messages to this user
-					GalraNo.NextMD.Communications.DeliveryList dl =
-						new GalraNo.NextMD.Communications.DeliveryList(cdb, m_Message.Id, Session.CurrentUser.Id);
+					DeliveryList dl =
+						new DeliveryList(cdb, m_Message.Id, Session.CurrentUser.Id);
 					// if not found try deleting messages to any user
 					if (dl.Count == 0)
 					{
@@ -104,7 +104,7 @@ namespace GalraNo.NextMD.UI
 						// directly to the user. The list is kept only if one of its address ids
 						// matches, case-insensitively, a profile of this user in the current
 						// practice.
-						dl = new GalraNo.NextMD.Communications.DeliveryList(cdb, m_Message);
+						dl = new DeliveryList(cdb, m_Message);
 						if (dl.Count > 0)
 						{
 							GalraNo.NextMD.Managers.OnlineProfileManager Opm = new OnlineProfileManager(Session);
@@ -166,7 +166,7 @@ namespace GalraNo.NextMD.UI
 		{
 			GalraNo.NextMD.Interop.EmrReportEngine emrEngine =
 				new GalraNo.NextMD.Interop.EmrReportEngine(UtilityFunctions.GetExecutableFolder());
-			GalraNo.NextMD.Communications.DeliveryAddress dlItem;
+			DeliveryAddress dlItem;
 			XmlDocument resultDOM = new XmlDocument();
 			resultDOM.LoadXml(ResultXML);
 
@@ -208,9 +208,9 @@ namespace GalraNo.NextMD.UI
 			emrEngine.UserId = int.Parse(this.Session.CurrentUser.Id);
 
 			// insert report results list
-			dlItem = new GalraNo.NextMD.Communications.DeliveryAddress();
+			dlItem = new DeliveryAddress();
 			dlItem.AddressId = null;
-			dlItem.AddressType = GalraNo.NextMD.Communications.DeliveryAddressType.PatientReportList;
+			dlItem.AddressType = DeliveryAddressType.PatientReportList;
 			dlItem.CommunicationsId = m_Message.Id;
 			if (string.IsNullOrEmpty(reportName))
 			{
@@ -436,7 +436,7 @@ namespace GalraNo.NextMD.UI
 					// of auditing.
 					try
 					{
-						GalraNo.NextMD.Auditing.Audit.GetInstance().MessageMarkedCompleted(m_Message.Id, pid, emrPersonId);
+						GalraNo.GaldaRel.Auditing.Audit.GetInstance().MessageMarkedCompleted(m_Message.Id, pid, emrPersonId);
 					}
 					catch
 					{ } // don't want this to fail if audit is off
@@ -446,7 +446,7 @@ namespace GalraNo.NextMD.UI
 					this.Text = this.Text.Replace(" - [Complete]", "");
 					try
 					{
-						GalraNo.NextMD.Auditing.Audit.GetInstance().MessageMarkedUncompleted(m_Message.Id, pid, emrPersonId);
+						GalraNo.GaldaRel.Auditing.Audit.GetInstance().MessageMarkedUncompleted(m_Message.Id, pid, emrPersonId);
 					}
 					catch
 					{ } // don't want this to fail if audit is off
@@ -465,7 +465,7 @@ namespace GalraNo.NextMD.UI
 		{
 			// populate the context menu with all defined default responses
 			this.contextMenuDefaultResponses1.AddVariables(Session);
-			this.m_richTextEditor.CurrentCategory = GalraNo.NextMD.Practice.DefaultResponseCategory.MESSAGE_CENTER;
+			this.m_richTextEditor.CurrentCategory = GalraNo.GaldaRel.Practice.DefaultResponseCategory.MESSAGE_CENTER;
 		}
 		#endregion
 
@@ -499,7 +499,7 @@ namespace GalraNo.NextMD.UI
 
 			// set this user as the sender of the message
 			m_Message.SenderID = Session.CurrentUser.Id;
-			m_Message.SenderType = GalraNo.NextMD.Communications.DeliveryAddressType.User;
+			m_Message.SenderType = DeliveryAddressType.User;
 			m_Message.SenderName = Session.CurrentUser.ToString();
 			m_Message.Completed = prevMessage.Completed;
 
@@ -560,7 +560,7 @@ namespace GalraNo.NextMD.UI
 
 			// set this user as the sender of the message
 			m_Message.SenderID = Session.CurrentUser.Id;
-			m_Message.SenderType = GalraNo.NextMD.Communications.DeliveryAddressType.User;
+			m_Message.SenderType = DeliveryAddressType.User;
 			m_Message.SenderName = Session.CurrentUser.ToString();
 			// The reply inherits the completed state of the message it answers.
 			m_Message.Completed = prevMessage.Completed;
@@ -703,13 +703,13 @@ namespace GalraNo.NextMD.UI
 				// bring up selected patient as a menu item
 				if (!this.contextMenuTo.Items.ContainsKey("mnuSelectedPatient"))
 				{
-					FetchActiveNextMDPatient();
-					if (m_SelectedActiveNextMDPatient != null)
+					FetchActiveGaldaRelPatient();
+					if (m_SelectedActiveGaldaRelPatient != null)
 					{
 						ToolStripMenuItem mnuPatient = new ToolStripMenuItem();
 						mnuPatient.Name = "mnuSelectedPatient";
-						mnuPatient.Text = string.Format("{0} {1}", m_SelectedActiveNextMDPatient.FirstName, m_SelectedActiveNextMDPatient.LastName);
-						mnuPatient.Tag = m_SelectedActiveNextMDPatient;
+						mnuPatient.Text = string.Format("{0} {1}", m_SelectedActiveGaldaRelPatient.FirstName, m_SelectedActiveGaldaRelPatient.LastName);
+						mnuPatient.Tag = m_SelectedActiveGaldaRelPatient;
 						mnuPatient.Image = global::GalraNo.NextMD.UI.Properties.Resources.imgUser_16x16; //bug 30585 
 						mnuPatient.ImageTransparentColor = System.Drawing.Color.Magenta; //bug 30585
 						mnuPatient.Click += new EventHandler(mnuSelectedPatient_Click);
@@ -727,13 +727,13 @@ namespace GalraNo.NextMD.UI
 				// bring up selected patient as a menu item
 				if (!this.m_mnuAddRecipient.DropDownItems.ContainsKey("mnuSelectedPatient"))
 				{
-					FetchActiveNextMDPatient();
-					if (m_SelectedActiveNextMDPatient != null)
+					FetchActiveGaldaRelPatient();
+					if (m_SelectedActiveGaldaRelPatient != null)
 					{
 						ToolStripMenuItem mnuPatient = new ToolStripMenuItem();
 						mnuPatient.Name = "mnuSelectedPatient";
-						mnuPatient.Text = string.Format("{0} {1}", m_SelectedActiveNextMDPatient.FirstName, m_SelectedActiveNextMDPatient.LastName);
-						mnuPatient.Tag = m_SelectedActiveNextMDPatient;
+						mnuPatient.Text = string.Format("{0} {1}", m_SelectedActiveGaldaRelPatient.FirstName, m_SelectedActiveGaldaRelPatient.LastName);
+						mnuPatient.Tag = m_SelectedActiveGaldaRelPatient;
 						mnuPatient.Image = global::GalraNo.NextMD.UI.Properties.Resources.imgUser_16x16; //bug 30585
 						mnuPatient.ImageTransparentColor = System.Drawing.Color.Magenta; //bug 30585
 						mnuPatient.Click += new EventHandler(mnuSelectedPatient_Click);
@@ -755,16 +755,16 @@ namespace GalraNo.NextMD.UI
 			// only do this for new and reply messages
 			if (m_Mode != Modes.Reading)
 			{
-				FetchActiveNextMDPatient();
+				FetchActiveGaldaRelPatient();
 				// Unlike the context menus, this submenu is rebuilt each time it is populated.
 				mnuItem.DropDownItems.Clear();
-				if (m_SelectedActiveNextMDPatient != null)
+				if (m_SelectedActiveGaldaRelPatient != null)
 				{
 					// add option to add selected patient
 					ToolStripMenuItem toPatMenu = new ToolStripMenuItem();
 					toPatMenu.Name = "mnuSelectedPatient";
-					toPatMenu.Text = string.Format("{0} {1}", m_SelectedActiveNextMDPatient.FirstName, m_SelectedActiveNextMDPatient.LastName);
-					toPatMenu.Tag = m_SelectedActiveNextMDPatient;
+					toPatMenu.Text = string.Format("{0} {1}", m_SelectedActiveGaldaRelPatient.FirstName, m_SelectedActiveGaldaRelPatient.LastName);
+					toPatMenu.Tag = m_SelectedActiveGaldaRelPatient;
 					toPatMenu.Click += new EventHandler(mnuSelectedPatient_Click);
 					mnuItem.DropDownItems.Add(toPatMenu);
 
@@ -783,7 +783,7 @@ namespace GalraNo.NextMD.UI
 			{
 				using (GalraNo.NextMD.Data.ClientDatabaseConnection cdb = new GalraNo.NextMD.Data.ClientDatabaseConnection())
 				{
-					GalraNo.NextMD.Guardian.NGWebPersonCollection personColl = new GalraNo.NextMD.Guardian.NGWebPersonCollection(cdb, m_presetPatRecipientId, false);
+					GalraNo.GaldaRel.Guardian.NGWebPersonCollection personColl = new GalraNo.GaldaRel.Guardian.NGWebPersonCollection(cdb, m_presetPatRecipientId, false);
 					// A preset recipient id is used only for new messages and takes precedence
 					// over the active patient.
 					if (m_Mode == Modes.New && personColl.Count > 0)
@@ -792,12 +792,12 @@ namespace GalraNo.NextMD.UI
 					}
 				}
 			}
-			else if (m_Mode == Modes.New && m_includeActiveNextMDPatient)
+			else if (m_Mode == Modes.New && m_includeActiveGaldaRelPatient)
 			{
-				FetchActiveNextMDPatient();
-				if (m_SelectedActiveNextMDPatient != null)
+				FetchActiveGaldaRelPatient();
+				if (m_SelectedActiveGaldaRelPatient != null)
 				{
-					AddPersonToDelivList(m_SelectedActiveNextMDPatient);
+					AddPersonToDelivList(m_SelectedActiveGaldaRelPatient);
 				}
 			}
 		}
@@ -1022,4 +1022,4 @@ namespace GalraNo.NextMD.UI
 
 		#endregion
 	}
-}	//namespace GalraNo.NextMD.UI
+}	//namespace GalraNo.GaldaRel.UI

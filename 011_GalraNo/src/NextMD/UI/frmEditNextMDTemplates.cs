@@ -397,7 +397,7 @@ namespace GalraNo.NextMD.UI
 
 								try
 								{
-									Audit.GetInstance().TemplateAddedToTemplateSet(
+									GalraNo.GaldaRel.Auditing.Audit.GetInstance().TemplateAddedToTemplateSet(
 										member.EMRTemplateId, set.Id, member.EMRTemplateName, set.Name);
 								}
 								catch
@@ -874,7 +874,7 @@ namespace GalraNo.NextMD.UI
 			{
 				try
 				{
-					Audit.GetInstance().TemplateSetPublished(
+					GalraNo.GaldaRel.Auditing.Audit.GetInstance().TemplateSetPublished(
 						member.EMRTemplateId, set.Id, set.Name);
 				}
 				catch
@@ -979,7 +979,7 @@ namespace GalraNo.NextMD.UI
 
 					try
 					{
-						Audit.GetInstance().TemplateRemovedFromTemplateSet(
+						GalraNo.GaldaRel.Auditing.Audit.GetInstance().TemplateRemovedFromTemplateSet(
 							member.EMRTemplateId, set.Id, member.EMRTemplateName, set.Name);
 					}
 					catch

@@ -73,7 +73,7 @@ namespace GalraNo.NextMD.UI
                         wqc.Save(db, Session.CurrentUser);
                         wqc.Export(db, Session.CurrentUser);
 
-                        Auditing.Audit.GetInstance().IMHFormSent(wqc.Id, wqc.NXPatientID, null);
+                        GalraNo.GaldaRel.Auditing.Audit.GetInstance().IMHFormSent(wqc.Id, wqc.NXPatientID, null);
                     }
                 }
                 // Reached only when every checked form was sent; on an exception the dialog stays

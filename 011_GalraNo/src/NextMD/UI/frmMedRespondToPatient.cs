@@ -619,7 +619,7 @@ namespace GalraNo.NextMD.UI
 						| System.Windows.Forms.AnchorStyles.Right)));
 			this.m_richTextEditor.AutoAddNewLine = false;
 			this.m_richTextEditor.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-			this.m_richTextEditor.CurrentCategory = GalraNo.NextMD.Practice.DefaultResponseCategory.Messages;
+			this.m_richTextEditor.CurrentCategory = GalraNo.GaldaRel.Practice.DefaultResponseCategory.Messages;
 			this.m_richTextEditor.InitialDockingState = GalraNo.NextMD.UI.RichTextEditor.DockedLocation.enFloatLeft;
 			this.m_richTextEditor.Location = new System.Drawing.Point(0, 18);
 			this.m_richTextEditor.Margin = new System.Windows.Forms.Padding(4);

@@ -1219,7 +1219,7 @@ namespace GalraNo.NextMD.UI
 									{                                        
 										gridItem.SenderDeleteFlag = true;
 										senderItems.Add(gridItem);
-										Audit.GetInstance().MessageDeletedBySender(gridItem.Id, userNameDigest, applicationObjectType, sourceApp);
+										GalraNo.GaldaRel.Auditing.Audit.GetInstance().MessageDeletedBySender(gridItem.Id, userNameDigest, applicationObjectType, sourceApp);
 									}
 									else
 									{
@@ -1259,7 +1259,7 @@ namespace GalraNo.NextMD.UI
                                             // deleted, even when the lookup returned several.
                                             updateDeliveryList[0].IsDeleted = true;
                                             recipientItems.Add(updateDeliveryList[0]);
-                                            Audit.GetInstance().MessageDeletedByRecipient(gridItem.Id, userNameDigest, applicationObjectType, sourceApp);
+                                            GalraNo.GaldaRel.Auditing.Audit.GetInstance().MessageDeletedByRecipient(gridItem.Id, userNameDigest, applicationObjectType, sourceApp);
 									}
 									}
 								}

@@ -189,3 +189,26 @@ namespace GalraNo.GaldaRel.UI
     {
     }
 }
+
+namespace GalraNo.GaldaRel.UI
+{
+    /// <summary>What the portal communication form is doing with its message.</summary>
+    internal enum Modes
+    {
+        Composing,
+        Reading,
+        Replying,
+        // The form's other half names composing a new message New.
+        New = Composing
+    }
+}
+
+namespace GalraNo.GaldaRel.UI
+{
+    /// <summary>A choice of the unread-notification interval: its text and its number of weeks.</summary>
+    public class UnitsWeek
+    {
+        public string Name { get; set; }
+        public int Value { get; set; }
+    }
+}

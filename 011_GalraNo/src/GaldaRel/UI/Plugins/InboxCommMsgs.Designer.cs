@@ -272,7 +272,7 @@ namespace GalraNo.GaldaRel.UI.Plugins
         private System.Windows.Forms.ToolStripMenuItem m_mnuMarkAsIncomplete;
         
         private LocalizableString m_sNotGaldaRelPatient;
-        private EMR.ctlEncoulterContextMenu m_mnuAddToChart;
+        private ctlEncoulterContextMenu m_mnuAddToChart;
         private System.Windows.Forms.ToolStripMenuItem m_mnuAddToEncounter;
         private System.Windows.Forms.ToolStripMenuItem m_mnuForward;
     }

@@ -1293,11 +1293,11 @@ namespace GalraNo.GaldaRel.UI.Plugins
                         
                         if (completeStatus)
                         {
-                            Audit.GetInstance().MessageMarkedCompleted(communication.Id, sSenderId, sFromToIndicator);
+                            GalraNo.GaldaRel.Auditing.Audit.GetInstance().MessageMarkedCompleted(communication.Id, sSenderId, sFromToIndicator);
                         }
                         else
                         {
-                            Audit.GetInstance().MessageMarkedUncompleted(communication.Id, sSenderId, sFromToIndicator);
+                            GalraNo.GaldaRel.Auditing.Audit.GetInstance().MessageMarkedUncompleted(communication.Id, sSenderId, sFromToIndicator);
                         }
                     }
                 }

@@ -88,6 +88,16 @@ namespace GalraNo.GaldaRel.UI.Plugins
             return false;
         }
 
+        /// <summary>
+        /// A restricted item is not opened: asks the user whether to forward it instead; true where the
+        /// user agrees.
+        /// </summary>
+        protected bool ForwardRestrictedItem()
+        {
+            return MessageBox.Show("*** Access Restricted ***\n\r\n\rThe item can't be opened. Forward it instead?", "View Message",
+                MessageBoxButtons.YesNo, MessageBoxIcon.Warning) == DialogResult.Yes;
+        }
+
         /// <summary>The page's own container first, then the provider the host set.</summary>
         protected override object GetService(Type service)
         {

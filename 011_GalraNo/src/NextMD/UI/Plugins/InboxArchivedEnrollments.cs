@@ -106,7 +106,7 @@ namespace GalraNo.NextMD.UI.Plugins
 			//Set options
 			if(!DesignMode)
 			{
-				// These values replace the designer's false values and InboxType.Inbox, so the tab
+				// These values replace the designer's false values and InboxType.enInbox, so the tab
 				// starts in the archived view showing every status until LoadSettings applies the
 				// user's saved choices.
 				m_ocxEnrollmentRequestGrid.IncludeNewAndPendingItems =
@@ -114,7 +114,7 @@ namespace GalraNo.NextMD.UI.Plugins
 				m_ocxEnrollmentRequestGrid.IncludeAcceptedItems =
 				m_ocxEnrollmentRequestGrid.IncludeRejectedItems =
 				m_ocxEnrollmentRequestGrid.IncludeForwardedItems = true;
-				m_ocxEnrollmentRequestGrid.InboxType = InboxType.Archived;
+				m_ocxEnrollmentRequestGrid.InboxType = InboxType.enArchived;
 			}
 
 			m_FirstActivation = true;
@@ -496,7 +496,7 @@ namespace GalraNo.NextMD.UI.Plugins
 			this.m_ocxEnrollmentRequestGrid.CanceledFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F, System.Drawing.FontStyle.Italic);
 			this.m_ocxEnrollmentRequestGrid.ContextMenuStrip = this.m_Menu;
 			this.m_ocxEnrollmentRequestGrid.Dock = System.Windows.Forms.DockStyle.Fill;
-			this.m_ocxEnrollmentRequestGrid.InboxType = InboxType.Inbox;
+			this.m_ocxEnrollmentRequestGrid.InboxType = InboxType.enInbox;
 			this.m_ocxEnrollmentRequestGrid.IncludeAcceptedItems = false;
 			this.m_ocxEnrollmentRequestGrid.IncludeDeletedItems = false;
 			this.m_ocxEnrollmentRequestGrid.IncludeForwardedItems = false;

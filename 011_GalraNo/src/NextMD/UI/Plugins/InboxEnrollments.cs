@@ -87,7 +87,7 @@ namespace GalraNo.NextMD.UI.Plugins
                 m_ocxEnrollmentRequestGrid.IncludeAcceptedItems = true;
                 m_ocxEnrollmentRequestGrid.IncludeRejectedItems = true;
                 m_ocxEnrollmentRequestGrid.IncludeForwardedItems = true;
-                m_ocxEnrollmentRequestGrid.InboxType = InboxType.MyInbox;
+                m_ocxEnrollmentRequestGrid.InboxType = InboxType.enInbox;
             }
             m_FirstActivation = true;
 		}
@@ -583,7 +583,7 @@ namespace GalraNo.NextMD.UI.Plugins
             this.m_ocxEnrollmentRequestGrid.CanceledFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F, System.Drawing.FontStyle.Italic);
             this.m_ocxEnrollmentRequestGrid.ContextMenuStrip = this.m_Menu;
             this.m_ocxEnrollmentRequestGrid.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.m_ocxEnrollmentRequestGrid.InboxType = GalraNo.NextMD.Models.InboxType.MyInbox;
+            this.m_ocxEnrollmentRequestGrid.InboxType = InboxType.enInbox;
             this.m_ocxEnrollmentRequestGrid.IncludeAcceptedItems = false;
             this.m_ocxEnrollmentRequestGrid.IncludeDeletedItems = false;
             this.m_ocxEnrollmentRequestGrid.IncludeForwardedItems = false;

@@ -122,7 +122,7 @@ namespace GalraNo.NextMD.UI.Plugins
                 // All filters start true here. Activate replaces them through LoadSettings before
                 // the first refresh, so these values only matter until then or in design mode.
                 m_ocxEnrollmentRequestGrid.IncludeNewAndPendingItems = m_ocxEnrollmentRequestGrid.IncludeDeletedItems = m_ocxEnrollmentRequestGrid.IncludeAcceptedItems = m_ocxEnrollmentRequestGrid.IncludeRejectedItems  =  m_ocxEnrollmentRequestGrid.IncludeForwardedItems= true;
-                m_ocxEnrollmentRequestGrid.InboxType = InboxType.Outbox;
+                m_ocxEnrollmentRequestGrid.InboxType = InboxType.enOutbox;
             }
 
             m_FirstActivation = true;

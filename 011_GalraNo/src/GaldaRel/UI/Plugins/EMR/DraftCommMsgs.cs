@@ -5,7 +5,6 @@ using GalraNo.Core.ExceptionHandling;
 using GalraNo.GaldaRel.Communications;
 using GalraNo.GaldaRel.Core;
 using GalraNo.GaldaRel.Data;
-using GalraNo.GaldaRel.MessageBox;
 using GalraNo.GaldaRel.UI.Properties;
 
 

@@ -58,7 +58,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                 GaldaRelEvents.AppointmentRequestHandled.Subscribe(this.AppointmentRequestHandled);
 
                 // The EPM host never shows the new-encounter and send-task menu entries.
-                if (this.GaldaRelServices.HostApplication == GaldaRel.GaldaRelServices.HostApplicationType.EPM)
+                if (this.GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM)
                 {
                     m_mnuAddToNewEncounter.Visible = false;
                     m_mnuSendTaskTo.Visible = false;
@@ -430,7 +430,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                 {
                     // In the EPM host the new-encounter options are turned off even when items are
                     // selected.
-                    if (this.GaldaRelServices.HostApplication == GaldaRel.GaldaRelServices.HostApplicationType.EPM)
+                    if (this.GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM)
                     {
                         m_mnuAddToChart.ShowNewEncUnlocked = false;
                         m_mnuAddToChart.ShowNewEncLocked = false;

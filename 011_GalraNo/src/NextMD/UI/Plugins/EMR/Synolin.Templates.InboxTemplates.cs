@@ -260,7 +260,7 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
             }
         }
 
-        private void ocxRoutingLists1_OnRoutingRulesSelected(GalraNo.NextMD.Communications.UserRoutingRulesCollection rules)
+        private void ocxRoutingLists1_OnRoutingRulesSelected(UserRoutingRulesCollection rules)
         {
             // if we are "DesignTime" just quit
             if (this.DesignMode) return;

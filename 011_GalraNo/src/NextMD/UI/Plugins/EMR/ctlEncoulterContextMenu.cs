@@ -83,21 +83,21 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 			// The default option is only shown as checked when ShowDefaultCheckbox was true at the
 			// time the items were built. Because CustomizeMenu rebuilds the items, a value set
 			// after construction takes effect on the next CustomizeMenu call.
-			m_NewEncLocked.Checked = (m_isShowDefaultCheckbox && NextMDSessionGlobals.Instance.DefaultChartOption == GalraNo.NextMD.Practice.DefaultChartOption.AddToNewEncLocked) ? true : false;
+			m_NewEncLocked.Checked = (m_isShowDefaultCheckbox && NextMDSessionGlobals.Instance.DefaultChartOption == GalraNo.GaldaRel.Practice.DefaultChartOption.AddToNewEncLocked) ? true : false;
 			m_NewEncLocked.Click += new EventHandler(m_NewEncLocked_Click);
 			this.Items.Add(m_NewEncLocked);
 
 			m_NewEncUnlocked = new ToolStripMenuItem();
 			m_NewEncUnlocked.Name = "mnuNewEncUnlocked";
 			m_NewEncUnlocked.Text = "Add To New Encounter (Unlocked)";
-			m_NewEncUnlocked.Checked = (m_isShowDefaultCheckbox && NextMDSessionGlobals.Instance.DefaultChartOption == GalraNo.NextMD.Practice.DefaultChartOption.AddToNewEncUnlocked) ? true : false;
+			m_NewEncUnlocked.Checked = (m_isShowDefaultCheckbox && NextMDSessionGlobals.Instance.DefaultChartOption == GalraNo.GaldaRel.Practice.DefaultChartOption.AddToNewEncUnlocked) ? true : false;
 			m_NewEncUnlocked.Click += new EventHandler(m_NewEncUnlocked_Click);
 			this.Items.Add(m_NewEncUnlocked);
 
 			m_UpdateOriginalEnc = new ToolStripMenuItem();
 			m_UpdateOriginalEnc.Name = "mnuAddToOriginalEnc";
 			m_UpdateOriginalEnc.Text = "Add to/Update Original Encounter";
-			m_UpdateOriginalEnc.Checked = (m_isShowDefaultCheckbox && NextMDSessionGlobals.Instance.DefaultChartOption == GalraNo.NextMD.Practice.DefaultChartOption.UpdateOriginalEnc) ? true : false;
+			m_UpdateOriginalEnc.Checked = (m_isShowDefaultCheckbox && NextMDSessionGlobals.Instance.DefaultChartOption == GalraNo.GaldaRel.Practice.DefaultChartOption.UpdateOriginalEnc) ? true : false;
 			m_UpdateOriginalEnc.Click += new EventHandler(m_UpdateOriginalEnc_Click);
 			this.Items.Add(m_UpdateOriginalEnc);
 		}
@@ -179,12 +179,12 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 
 								NextMDEvents.MailMessageCharted.Raise(this, new MailMessageEventArgs(newMsg));
 							}
-							else if (ngObj is GalraNo.NextMD.Appointments.NextMDAppointmentRequest)
+							else if (ngObj is NextMDAppointmentRequest)
 							{
-								GalraNo.NextMD.Appointments.NextMDAppointmentResponseCollection responses = new GalraNo.NextMD.Appointments.NextMDAppointmentResponseCollection(cdb, ngObj.Id);
+								NextMDAppointmentResponseCollection responses = new NextMDAppointmentResponseCollection(cdb, ngObj.Id);
 								GalraNo.NextMD.Practice.PatientChartManager chartManager = new GalraNo.NextMD.Practice.PatientChartManager(cdb);
 
-								chartManager.ChartApptResponse(cdb, (ngObj as GalraNo.NextMD.Appointments.NextMDAppointmentRequest), responses, GalraNo.NextMD.Practice.AddToChartType.NewEncounterLocked, string.Empty);
+								chartManager.ChartApptResponse(cdb, (ngObj as NextMDAppointmentRequest), responses, GalraNo.NextMD.Practice.AddToChartType.NewEncounterLocked, string.Empty);
 							}
 						}
 
@@ -350,14 +350,14 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 								
 								NextMDEvents.MailMessageCharted.Raise(this, new MailMessageEventArgs(newMsg));
 							}
-							else if( ngObj is GalraNo.NextMD.Appointments.NextMDAppointmentRequest )
+							else if( ngObj is NextMDAppointmentRequest )
 							{
-								GalraNo.NextMD.Appointments.NextMDAppointmentRequest request = ngObj as GalraNo.NextMD.Appointments.NextMDAppointmentRequest;
+								NextMDAppointmentRequest request = ngObj as NextMDAppointmentRequest;
 								GalraNo.NextMD.Practice.PatientChart.AddApptRequestToNewEncounter(cdb,m_CurrentUser, m_CurrentEnterpriseEmrId, request, m_CurrentEmrProviderId, m_CurrentEmrLocationId, isLocked);
 							}
-							else if( ngObj is GalraNo.NextMD.Medications.MedicationRenewalTransaction )
+							else if( ngObj is GalraNo.GaldaRel.Medications.MedicationRenewalTransaction )
 							{
-								GalraNo.NextMD.Medications.MedicationRenewalTransaction transaction = ngObj as GalraNo.NextMD.Medications.MedicationRenewalTransaction;
+								GalraNo.GaldaRel.Medications.MedicationRenewalTransaction transaction = ngObj as GalraNo.GaldaRel.Medications.MedicationRenewalTransaction;
 								// The renewal needs the practice id set before it is charted, so
 								// CurrentPracticeEmrId must be assigned before the menu is used.
 								transaction.PracticeId = m_CurrentPracticeEmrId;
@@ -409,19 +409,19 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 				{
 					string patientID = string.Empty;
 					NGWebObject ngObj = m_Objects[0];
-					if (ngObj is GalraNo.NextMD.Communications.NextMDCommunication)
+					if (ngObj is NextMDCommunication)
 					{
-						GalraNo.NextMD.Communications.NextMDCommunication msg = ngObj as GalraNo.NextMD.Communications.NextMDCommunication;
+						NextMDCommunication msg = ngObj as NextMDCommunication;
 						patientID = this.FindPatientID(cdb, msg);
 					}
-					else if (ngObj is GalraNo.NextMD.Appointments.NextMDAppointmentRequest)
+					else if (ngObj is NextMDAppointmentRequest)
 					{
-						GalraNo.NextMD.Appointments.NextMDAppointmentRequest request = ngObj as GalraNo.NextMD.Appointments.NextMDAppointmentRequest;
+						NextMDAppointmentRequest request = ngObj as NextMDAppointmentRequest;
 						patientID = request.PatientId;
 					}
-					else if (ngObj is GalraNo.NextMD.Medications.MedicationRenewalTransaction)
+					else if (ngObj is GalraNo.GaldaRel.Medications.MedicationRenewalTransaction)
 					{
-						GalraNo.NextMD.Medications.MedicationRenewalTransaction transaction = ngObj as GalraNo.NextMD.Medications.MedicationRenewalTransaction;
+						GalraNo.GaldaRel.Medications.MedicationRenewalTransaction transaction = ngObj as GalraNo.GaldaRel.Medications.MedicationRenewalTransaction;
 						patientID = transaction.PatientId;
 					}
 
@@ -561,14 +561,14 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 							PatientChart.AddMessage(cdb, m_CurrentUser, m_CurrentEnterpriseEmrId, patientId, encounter.Id, newMsg);
 							NextMDEvents.MailMessageCharted.Raise(this, new MailMessageEventArgs(newMsg));
 						}
-						else if (m_Objects[0] is GalraNo.NextMD.Appointments.NextMDAppointmentRequest)
+						else if (m_Objects[0] is NextMDAppointmentRequest)
 						{
-							GalraNo.NextMD.Appointments.NextMDAppointmentRequest request = m_Objects[0] as GalraNo.NextMD.Appointments.NextMDAppointmentRequest;
+							NextMDAppointmentRequest request = m_Objects[0] as NextMDAppointmentRequest;
 							GalraNo.NextMD.Practice.PatientChart.AddApptRequest(cdb, m_CurrentUser, encounter.Id, m_CurrentEnterpriseEmrId, request );
 						}
-						else if (m_Objects[0] is GalraNo.NextMD.Medications.MedicationRenewalTransaction)
+						else if (m_Objects[0] is GalraNo.GaldaRel.Medications.MedicationRenewalTransaction)
 						{
-							GalraNo.NextMD.Medications.MedicationRenewalTransaction transaction = m_Objects[0] as GalraNo.NextMD.Medications.MedicationRenewalTransaction;
+							GalraNo.GaldaRel.Medications.MedicationRenewalTransaction transaction = m_Objects[0] as GalraNo.GaldaRel.Medications.MedicationRenewalTransaction;
 							transaction.PracticeId = m_CurrentPracticeEmrId;
 							GalraNo.NextMD.Practice.PatientChart.AddMedRenewal(cdb, m_CurrentUser, encounter.Id, m_CurrentEnterpriseEmrId, transaction);
 						}
