@@ -14,7 +14,7 @@ namespace GalraNo.NextMD.Core
     /// also name this class GalraNo.GaldaRel.UtilityFunctions and GalraNo.NextMD.UtilityFunctions:
     /// those are the same class under the other names (see UtilityFunctionsNames.cs).
     /// </summary>
-    public class UtilityFunctions
+    public partial class UtilityFunctions
     {
         protected UtilityFunctions()
         { }

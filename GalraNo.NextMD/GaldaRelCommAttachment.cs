@@ -8,7 +8,7 @@ namespace GalraNo.GaldaRel.Communications
 {
     /// <summary>A file attached to a portal mail (table nx_comm_attachment).</summary>
     [Serializable]
-    public class GaldaRelCommAttachment : NGWebRowObject
+    public partial class GaldaRelCommAttachment : NGWebRowObject
     {
         public GaldaRelCommAttachment()
         { }

@@ -6,7 +6,7 @@ namespace GalraNo.GaldaRel.Practice
 {
     /// <summary>A portal feature a practice has set (table brilelix_practice_web_settings): its name and whether it is on.</summary>
     [Serializable]
-    public class GaldaRelPracticeWebSetting : NGWebRowObject
+    public partial class GaldaRelPracticeWebSetting : NGWebRowObject
     {
         public GaldaRelPracticeWebSetting()
         { }

@@ -14,7 +14,7 @@ namespace GalraNo.GaldaRel.Templates
     /// recurrence_days days from next_recurrence_date the set is sent to the patient once more.
     /// </summary>
     [Serializable]
-    public class GaldaRelTemplateAssignment : NGWebRowObject
+    public partial class GaldaRelTemplateAssignment : NGWebRowObject
     {
         public const string RecurrenceMessageType = "RECURRING_TEMPLATE";
 

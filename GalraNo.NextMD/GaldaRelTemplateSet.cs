@@ -6,7 +6,7 @@ namespace GalraNo.GaldaRel.Templates
 {
     /// <summary>A set of online forms (templates) that a practice assigns to patients (table template_set).</summary>
     [Serializable]
-    public class GaldaRelTemplateSet : NGWebRowObject
+    public partial class GaldaRelTemplateSet : NGWebRowObject
     {
         public GaldaRelTemplateSet()
         { }

@@ -18,7 +18,7 @@ namespace GalraNo.GaldaRel.Guardian
 
     /// <summary>A person known to the portal (table nx_person): a patient, guardian or user.</summary>
     [Serializable]
-    public class NGWebPerson : NGWebObject
+    public partial class NGWebPerson : NGWebObject
     {
         public NGWebPerson()
         {

@@ -6,7 +6,7 @@ namespace GalraNo.GaldaRel.Practice
 {
     /// <summary>A person's enrollment on the portal through a practice (table portal_enrollments).</summary>
     [Serializable]
-    public class NGWebEnrollment : NGWebRowObject
+    public partial class NGWebEnrollment : NGWebRowObject
     {
         public NGWebEnrollment()
         { }

@@ -11,7 +11,7 @@ namespace GalraNo.NextMD.Practice
 {
     /// <summary>A person of the practice management database (table person) as the portal enrolls it.</summary>
     [Serializable]
-    public class NextMDPatient : GalraNo.GaldaRel.NGWebObject
+    public partial class NextMDPatient : GalraNo.GaldaRel.NGWebObject
     {
         internal const string Columns = "person_id, person_nbr, first_name, last_name, date_of_birth, enterprise_id, practice_id";
 

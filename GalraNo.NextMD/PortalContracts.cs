@@ -135,7 +135,7 @@ namespace GalraNo.GaldaRel
     /// The session of the portal's administration screens: the logged-in user and the practice and
     /// enterprise worked on. One instance per process (Instance), passed to the models and managers.
     /// </summary>
-    public class GaldaRelSessionGlobals : GalraNo.GaldaRel.Contracts.ISession
+    public partial class GaldaRelSessionGlobals : GalraNo.GaldaRel.Contracts.ISession
     {
         static GaldaRelSessionGlobals s_Instance;
 
@@ -232,7 +232,11 @@ namespace GalraNo.GaldaRel.Contracts
     public enum GaldaRelRoutingNodeTypes
     {
         Root, Top, CancelTop, CancelFallBack, EnrollTop, Case, CaseEPM, CaseEvent, Class, Department, Resource,
-        EPMResource, Event, External, Location, MessageType, UserRoute, GroupRoute, InboxGroupRoute
+        EPMResource, Event, External, Location, MessageType, UserRoute, GroupRoute, InboxGroupRoute,
+        // The kinds the portal screens route to besides; no source gives their values, so they follow on.
+        User, TaskGroup, SecurityGroup, Security, Delegate, Recipient, Provider, ProviderClasses, PrimaryClinician,
+        OnlineIdentity, OnlineProfile, OnlineProfileUser, OnlineProfileTaskGroup, OnlineProfileSecurityGroup,
+        CareProvider, CareProviderCategory
     }
 
     public enum GaldaRelAppointmentRequestType { None, NonRealTime, Realtime }
@@ -422,9 +426,19 @@ namespace GalraNo.GaldaRel.Contracts
         public string PracticeId { get; set; }
     }
 
-    public enum CustomNotificationType { CustomNotificationTemplate, CustomNotificationReminderLetter, CustomNotificationLetter, CustomNotificationCopy }
+    public enum CustomNotificationType
+    {
+        CustomNotificationTemplate, CustomNotificationReminderLetter, CustomNotificationLetter, CustomNotificationCopy,
+        // The name the template screen gives the first.
+        Template = CustomNotificationTemplate
+    }
 
-    public enum EmailTemplateType { HTMLEmailTemplate, PlainTextTemplate, TextMessageTemplate }
+    public enum EmailTemplateType
+    {
+        HTMLEmailTemplate, PlainTextTemplate, TextMessageTemplate,
+        // The names the template screen gives them.
+        HTML = HTMLEmailTemplate, PlainText = PlainTextTemplate, TextMessage = TextMessageTemplate
+    }
 
     public interface IPracticeWebText
     {
@@ -492,7 +506,7 @@ namespace GalraNo.GaldaRel.Contracts
     }
 
     [Serializable]
-    public class ApptNotificationResourceItem : NGWebRowObject
+    public partial class ApptNotificationResourceItem : NGWebRowObject
     {
         public ApptNotificationResourceItem() { }
         public ApptNotificationResourceItem(IDataReader reader) : base(reader) { }
@@ -501,7 +515,7 @@ namespace GalraNo.GaldaRel.Contracts
     }
 
     [Serializable]
-    public class ApptNotificationConfigItem : NGWebRowObject
+    public partial class ApptNotificationConfigItem : NGWebRowObject
     {
         public ApptNotificationConfigItem() { }
         public ApptNotificationConfigItem(IDataReader reader) : base(reader) { }
@@ -514,7 +528,12 @@ namespace GalraNo.GaldaRel.Contracts
         public string delete_ind { get { return DeleteInd; } set { DeleteInd = value; } }
     }
 
-    public enum CertificatePurpose { None }
+    public enum CertificatePurpose
+    {
+        None,
+        // The payment provider's certificate (the statements screen); no source gives its value: only uniqueness matters.
+        PPE
+    }
 
     /// <summary>A certificate a practice connects with; the user name and passwords are kept encrypted.</summary>
     [Serializable]
@@ -687,6 +706,11 @@ namespace GalraNo.NextMD.Contracts
     public interface IEnrollmentRequest : IInboxItem
     {
         string RequestId { get; set; }
+        // What the enrollment screens read and set on a request besides.
+        string Id { get; }
+        string PersonName { get; }
+        int AssignedTo { get; set; }
+        GalraNo.GaldaRel.Practice.EmrPrincipalTypes AssignedToType { get; set; }
     }
 
     [Serializable]
@@ -700,6 +724,9 @@ namespace GalraNo.NextMD.Contracts
         public string NxEnterpriseId { get; set; }
         public string AssignedUserId { get; set; }
         public EnrollmentRequestStatuses CurrentStatus { get; set; }
+        public string PersonName { get; set; }
+        public int AssignedTo { get; set; }
+        public GalraNo.GaldaRel.Practice.EmrPrincipalTypes AssignedToType { get; set; }
     }
 
     public interface IEnrollmentRequestManager
@@ -725,6 +752,11 @@ namespace GalraNo.GaldaRel.Documents
         string Name { get; }
         string EncounterId { get; }
         bool IsSelected { get; set; }
+        // What the portal screens read and set on an image besides.
+        string PersonId { get; }
+        string DocumentId { get; }
+        string Comments { get; }
+        bool SendAnnotations { get; set; }
     }
 
     /// <summary>An item of a patient's chart that belongs to an encounter.</summary>
@@ -745,7 +777,7 @@ namespace GalraNo.GaldaRel.Documents
     }
 
     [Serializable]
-    public class ICSImage : EmrChartItem, IICSImage
+    public partial class ICSImage : EmrChartItem, IICSImage
     {
         public ICSImage() { }
         public ICSImage(IDataReader reader) : base(reader) { }
@@ -889,7 +921,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A visit of a patient (the screens and 055 name it under GalraNo.GaldaRel.Practice).</summary>
     [Serializable]
-    public class PatientEncounter : NGWebRowObject
+    public partial class PatientEncounter : NGWebRowObject
     {
         public PatientEncounter() { }
         public PatientEncounter(IDataReader reader) : base(reader) { }

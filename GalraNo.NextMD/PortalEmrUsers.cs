@@ -73,7 +73,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A recipient or assignee: a user, group or location known by id, type and name.</summary>
     [Serializable]
-    public class EmrPrincipal : NGWebObject
+    public partial class EmrPrincipal : NGWebObject
     {
         public EmrPrincipal()
         { }

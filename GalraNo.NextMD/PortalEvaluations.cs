@@ -15,6 +15,12 @@ namespace GalraNo.GaldaRel.Attributes
         }
 
         public int Length { get; private set; }
+
+        /// <summary>The length under the name the screens read.</summary>
+        public int Value
+        {
+            get { return Length; }
+        }
     }
 
     /// <summary>Marks a property whose column takes no null.</summary>
@@ -37,7 +43,21 @@ namespace GalraNo.GaldaRel.Appointments
         AwaitingPracticeAction = 4,
         AwaitingPatientAction = 5,
         /// <summary>An imported evaluation request waiting to be scheduled.</summary>
-        Standby = 6
+        Standby = 6,
+        // The statuses the portal screens name besides; no source gives their values, so they follow on.
+        New = 7,
+        Answered = 8,
+        Approved = 9,
+        Confirmed = 10,
+        Honored = 11,
+        Scheduled = 12,
+        Replied = 13,
+        PatientReplied = 14,
+        PracticeReplied = 15,
+        ReplyReceived = 16,
+        PatientCanceled = 17,
+        CancelledApptNotification = 18,
+        Cancelled = Canceled
     }
 
     /// <summary>The priority of an appointment request, stored as its number (0 where none is set).</summary>
@@ -47,7 +67,10 @@ namespace GalraNo.GaldaRel.Appointments
         Low = 1,
         Normal = 2,
         Standard = Normal,
-        High = 3
+        High = 3,
+        // The priorities the screens name besides; no source gives their values, so they follow on.
+        Urgent = 4,
+        Critical = 5
     }
 }
 
@@ -83,7 +106,7 @@ namespace GalraNo.GaldaRel.Communications
 
     /// <summary>An online identity of a practice (an online profile, row of nx_online_profile) that messages of a category are sent to.</summary>
     [Serializable]
-    public class OnlineIdentity : GaldaRelRoutingNode
+    public partial class OnlineIdentity : GaldaRelRoutingNode
     {
         public OnlineIdentity()
         { }
@@ -95,7 +118,7 @@ namespace GalraNo.GaldaRel.Communications
 
     /// <summary>The online identities of a practice for one message category, not deleted.</summary>
     [Serializable]
-    public class OnlineIdentitiesCollection : NGWebArrayList<OnlineIdentity>
+    public partial class OnlineIdentitiesCollection : NGWebArrayList<OnlineIdentity>
     {
         private const string SQL_SELECT = "SELECT * FROM nx_online_profile WHERE nx_practice_id = @nx_practice_id AND message_category = @message_category AND delete_ind = 'N'";
 

@@ -220,17 +220,8 @@ namespace GalraNo.GaldaRel.Practice
     }
 
     [Serializable] public class LanteToProvider : NGWebObject { }
-    /// <summary>Where a template (form) assigned to a patient stands.</summary>
-    public enum GaldaRelTemplateState
-    {
-        NotSet = 0,
-        Assigned,
-        Completed,
-        Deleted
-    }
-
     [Serializable]
-    public class GaldaRelTemplateSetMember : NGWebObject
+    public partial class GaldaRelTemplateSetMember : NGWebObject
     {
         public GaldaRelTemplateSetMember()
         { }
@@ -261,7 +252,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A patient's copy of a template: its data and state.</summary>
     [Serializable]
-    public class GaldaRelPatientTemplateData : NGWebObject
+    public partial class GaldaRelPatientTemplateData : NGWebObject
     {
         public GaldaRelPatientTemplateData()
         { }
@@ -415,7 +406,7 @@ namespace GalraNo.GaldaRel.Statements
 
     /// <summary>A practice's card-payment provider settings.</summary>
     [Serializable]
-    public class NGWebPaymentProviderConfig : NGWebObject
+    public partial class NGWebPaymentProviderConfig : NGWebObject
     {
         public string NXPracticeId { get; set; }
 
@@ -455,8 +446,6 @@ namespace GalraNo.GaldaRel.InstantMedicalHistory
         }
     }
 
-    [Serializable] public class NGWebIMHComplaintsCollection : NGWebObject { }
-    [Serializable] public class NGWebIMHPracticeComplaintCollection : NGWebObject { }
 }
 
 namespace GalraNo.GaldaRel.Medications
@@ -534,7 +523,7 @@ namespace GalraNo.GaldaRel.Statements
 {
     /// <summary>A card-payment provider of a practice (table nx_payment_provider).</summary>
     [Serializable]
-    public class NGWebPaymentProvider : NGWebObject
+    public partial class NGWebPaymentProvider : NGWebObject
     {
         public NGWebPaymentProvider()
         { }
@@ -585,7 +574,7 @@ namespace GalraNo.GaldaRel.Statements
 
     /// <summary>The practices' card-payment providers, deleted ones too where asked.</summary>
     [Serializable]
-    public class NGWebPayementProviderCollection : NGWebArrayList<NGWebPaymentProvider>, IDisposable
+    public partial class NGWebPayementProviderCollection : NGWebArrayList<NGWebPaymentProvider>, IDisposable
     {
         public NGWebPayementProviderCollection()
         { }
@@ -655,7 +644,7 @@ namespace GalraNo.GaldaRel.Guardian
 namespace GalraNo.GaldaRel.Appointments
 {
     /// <summary>A person's coming appointments, as the portal is sent them.</summary>
-    public class GaldaRelAppointmentsCollection : List<EPMAppointment>
+    public partial class GaldaRelAppointmentsCollection : List<EPMAppointment>
     {
         /// <summary>
         /// Queues each coming appointment of the person (table nx_appointment) to the portal as an
@@ -926,23 +915,8 @@ namespace GalraNo.GaldaRel.Practice
 
 namespace GalraNo.GaldaRel.Communications
 {
-    /// <summary>What a recipient address of a portal mail stands for.</summary>
-    public enum DeliveryAddressType
-    {
-        Account = 0,
-        User,
-        UserGroup,
-        SecurityGroupList,
-        ReportResultsLists,
-        UserList,
-        UserRouting,
-        Practice,
-        Person
-    }
-
     /// <summary>A recipient of a portal mail: who (AddressId) and what kind, and the report it came from.</summary>
-    [Serializable]
-    public class DeliveryAddress
+    public partial class DeliveryAddress
     {
         public DeliveryAddress()
         {
@@ -990,7 +964,7 @@ namespace GalraNo.GaldaRel.Communications
 
     /// <summary>The recipients of a portal mail.</summary>
     [Serializable]
-    public class DeliveryList : List<DeliveryAddress>
+    public partial class DeliveryList : List<DeliveryAddress>
     {
         public int CountByAddressType(DeliveryAddressType type)
         {
@@ -1064,7 +1038,7 @@ namespace GalraNo.GaldaRel.Communications
     }
 
     /// <summary>The users a routing list sends to (table user_routing_rules).</summary>
-    public class UserRoutingRulesCollection : NGWebArrayList<NGWebObject>
+    public partial class UserRoutingRulesCollection : NGWebArrayList<NGWebObject>
     {
         public UserRoutingRulesCollection()
         { }

@@ -51,12 +51,21 @@ namespace GalraNo.GaldaRel.Practice
     {
         Patient = 0,
         // A processor's report of a run (140); no source gives its value: only uniqueness matters.
-        ProcessingNote
+        ProcessingNote,
+        // The kinds the portal screens write; no source gives their values: only uniqueness matters.
+        Comment,
+        General,
+        NEW,
+        Normal,
+        Practice,
+        Text,
+        Undetermined,
+        Unspecified
     }
 
     /// <summary>A note on an object (a patient...), added on the server and sent to the site as ADD_NOTE.</summary>
     [Serializable]
-    public class GaldaRelObjectNote : NGWebObject
+    public partial class GaldaRelObjectNote : NGWebObject
     {
         public GaldaRelObjectNote()
         {
@@ -171,7 +180,7 @@ namespace GalraNo.GaldaRel.Appointments
 {
     /// <summary>A patient's request for an appointment (table nx_appointment_request), sent to the site as APT_REQ.</summary>
     [Serializable]
-    public class GaldaRelAppointmentRequest : NGWebObject
+    public partial class GaldaRelAppointmentRequest : NGWebObject
     {
         private const string SQL_SELECT = "SELECT * FROM nx_appointment_request WHERE row_id = @row_id";
 
@@ -269,7 +278,7 @@ namespace GalraNo.GaldaRel.Appointments
 
     /// <summary>An answer to an appointment request (who answered and the text), sent to the site as APT_RESP.</summary>
     [Serializable]
-    public class GaldaRelAppointmentResponse : NGWebObject
+    public partial class GaldaRelAppointmentResponse : NGWebObject
     {
         public GaldaRelAppointmentResponse()
         {
@@ -307,7 +316,7 @@ namespace GalraNo.GaldaRel.Appointments
 
     /// <summary>An appointment of the practice system (table nx_appointment) as it is queued to a site.</summary>
     [Serializable]
-    public class EPMAppointment : QueuedMessage
+    public partial class EPMAppointment : QueuedMessage
     {
         public EPMAppointment()
         {
@@ -507,7 +516,7 @@ namespace GalraNo.GaldaRel.Communications
 {
     /// <summary>A portal mail between a patient and a practice (table nx_communication).</summary>
     [Serializable]
-    public class GaldaRelCommunication : NGWebObject
+    public partial class GaldaRelCommunication : NGWebObject
     {
         public GaldaRelCommunication()
         {
@@ -698,7 +707,7 @@ namespace GalraNo.GaldaRel.Medications
 {
     /// <summary>A medication of a renewal request (table nx_med_renewal_item).</summary>
     [Serializable]
-    public class MedicationRenewalItem : NGWebObject
+    public partial class MedicationRenewalItem : NGWebObject
     {
         /// <summary>The patient's medication the renewal is for.</summary>
         public string PatientMedicationId { get; set; }
@@ -727,7 +736,7 @@ namespace GalraNo.GaldaRel.Medications
 
     /// <summary>A patient's request to renew medications (table nx_med_renewal), with its medications once loaded.</summary>
     [Serializable]
-    public class MedicationRenewalTransaction : NGWebObject
+    public partial class MedicationRenewalTransaction : NGWebObject
     {
         public MedicationRenewalTransaction()
         {

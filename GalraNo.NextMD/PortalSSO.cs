@@ -205,16 +205,6 @@ namespace GalraNo.GaldaRel.Practice
         /// <summary>The portal practice id of the person's practice (PracticeId) and its name.</summary>
         public string PracticeName { get; set; }
 
-        public string AddressLine1 { get; set; }
-
-        public string AddressLine2 { get; set; }
-
-        public string City { get; set; }
-
-        public string State { get; set; }
-
-        public string Zip { get; set; }
-
         /// <summary>Locks or unlocks the profile with no lock time, so no time-out lifts the lock.</summary>
         public void SetAccountLockStatusPermanant(ClientDatabaseConnection cdb, bool locked)
         {

@@ -110,7 +110,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A practice of the client database (table practice).</summary>
     [Serializable]
-    public class GaldaRelPractice : NGWebObject
+    public partial class GaldaRelPractice : NGWebObject
     {
         public GaldaRelPractice()
         {

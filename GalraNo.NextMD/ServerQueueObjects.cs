@@ -129,7 +129,7 @@ namespace GalraNo.GaldaRel.Communications
 {
     /// <summary>Portal mails (table nx_communication).</summary>
     [Serializable]
-    public class GaldaRelCommunicationsCollection : NGWebArrayList<GaldaRelCommunication>
+    public partial class GaldaRelCommunicationsCollection : NGWebArrayList<GaldaRelCommunication>
     {
         public GaldaRelCommunicationsCollection()
         { }

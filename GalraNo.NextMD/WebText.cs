@@ -22,6 +22,15 @@ namespace GalraNo.GaldaRel.Practice
         OnlineBillingBreakGlassNotificationEMail = 7400,
         /// <summary>The appointment reminder e-mail (the value is not given by any source: the practices' rows use it).</summary>
         Appointment_Reminder = 2000,
+        // The texts the practice screens edit; no source gives their values: only uniqueness matters.
+        ChartPreference = 2001,
+        CancelPopupReason,
+        InboxEntityDetailOption,
+        MyAppointmentsDisclaimer,
+        PHRDisclaimer,
+        SelfEnrollDisclaimer,
+        Statement_Disclaimer,
+        Statement_Recpt_Disclaimer,
         // The texts below that the message handlers (138) send: no source gives their values, only
         // uniqueness matters (each a practice's row by id), so they take new values, 1000 apart to leave
         // room for the e-mail formats.
@@ -117,7 +126,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A text of a practice (table practice_web_text), rendered with the values of the objects it is sent for.</summary>
     [Serializable]
-    public class GaldaRelPracticeWebText : GaldaRelTemplatedText
+    public partial class GaldaRelPracticeWebText : GaldaRelTemplatedText
     {
         public GaldaRelPracticeWebText()
         {
@@ -154,7 +163,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>The texts of a practice of one id.</summary>
     [Serializable]
-    public class GaldaRelPracticeWebTextCollection : NGWebArrayList<GaldaRelPracticeWebText>
+    public partial class GaldaRelPracticeWebTextCollection : NGWebArrayList<GaldaRelPracticeWebText>
     {
         public GaldaRelPracticeWebTextCollection()
         { }

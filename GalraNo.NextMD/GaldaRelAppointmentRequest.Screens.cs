@@ -1,0 +1,74 @@
+using System;
+using System.Web;
+using GalraNo.Data;
+using GalraNo.GaldaRel.Practice;
+using GalraNo.NextMD.Data;
+
+namespace GalraNo.GaldaRel.Appointments
+{
+    // What the appointment screens read and set on a patient's request besides (table nx_appointment_request).
+    public partial class GaldaRelAppointmentRequest
+    {
+        public string NxEnterpriseId { get; set; }
+        public string EmrPracticeId { get; set; }
+        public string SubCategoryId { get; set; }
+        public string ProxyId { get; set; }
+        public string PatientFirstName { get; set; }
+        public string PatientLastName { get; set; }
+        public string PatientHomePhone { get; set; }
+        public string PatientWorkPhone { get; set; }
+        public AppointmentRequestType RequestType { get; set; }
+        public string RequestedReason { get; set; }
+        public string RequestedOnlineIdId { get; set; }
+        public string RequestedOnlineIdName { get; set; }
+        public string RequestedLocationId { get; set; }
+        public AppointmentTimeframes RequestedTimeframe { get; set; }
+        public DateTime? RequestedWhen { get; set; }
+        public DateTime? RequestStartDate { get; set; }
+        public DateTime? RequestEndDate { get; set; }
+        public string RequestedDays1 { get; set; }
+        public string RequestedStartTime1 { get; set; }
+        public string RequestedEndTime1 { get; set; }
+        public string RequestedDays2 { get; set; }
+        public string RequestedStartTime2 { get; set; }
+        public string RequestedEndTime2 { get; set; }
+        public string ApprovedLocationId { get; set; }
+        public DateTime? ApprovedForDate { get; set; }
+        public string EPMAppointmentId { get; set; }
+        public string EventDesc { get; set; }
+        public string CancelledApptDate { get; set; }
+        public string CancelledApptStartTime { get; set; }
+
+        /// <summary>The user or group the request is passed to.</summary>
+        public string AssignedTo { get; set; }
+        public EmrPrincipalTypes AssignedToType { get; set; }
+
+        /// <summary>The notes kept on the request (LoadNotes reads them).</summary>
+        public GaldaRelObjectNoteCollection Notes { get; set; }
+
+        public void LoadNotes(ClientDatabaseConnection cdb)
+        {
+            Notes = new GaldaRelObjectNoteCollection();
+            using (System.Data.IDataReader reader = cdb.Query("SELECT row_id, note_text, created_by, create_timestamp FROM nx_object_note WHERE object_id = @object_id ORDER BY create_timestamp",
+                System.Data.CommandBehavior.Default, new SmartParam("@object_id", Id)))
+            {
+                while (reader.Read())
+                {
+                    GaldaRelObjectNote note = new GaldaRelObjectNote();
+                    note.Id = Convert.ToString(reader.GetValue(0));
+                    note.ObjectId = Id;
+                    note.Text = Convert.ToString(reader.GetValue(1));
+                    note.CreatedBy = Convert.ToString(reader.GetValue(2));
+                    if (!reader.IsDBNull(3))
+                        note.CreateTimeStamp = Convert.ToDateTime(reader.GetValue(3));
+                    Notes.Add(note);
+                }
+            }
+        }
+
+        public string HttpDecodedReason()
+        {
+            return HttpUtility.HtmlDecode(HttpUtility.UrlDecode(RequestedReason ?? string.Empty));
+        }
+    }
+}

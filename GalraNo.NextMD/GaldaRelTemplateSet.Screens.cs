@@ -1,0 +1,96 @@
+using System;
+using GalraNo.Data;
+using GalraNo.GaldaRel.Practice;
+using GalraNo.NextMD.Data;
+
+namespace GalraNo.GaldaRel.Templates
+{
+    // What the template screens read and set on a practice's template set besides: its templates
+    // (table template_set_member), its routing, its recurrence, and its publishing to the portal.
+    public partial class GaldaRelTemplateSet
+    {
+        public string NXPracticeID
+        {
+            get { return NxPracticeId; }
+            set { NxPracticeId = value; }
+        }
+        public string EMRPracticeId { get; set; }
+        public string Comments { get; set; }
+        public bool Default { get; set; }
+        public string SubCategoryId { get; set; }
+        public string OnlineIdentityId { get; set; }
+        public bool PrepopulateDemographicTemplates { get; set; }
+        public bool Recurring { get; set; }
+        public int RecurrenceInterval { get; set; }
+        public GaldaRelTemplateSetRecurranceIntervals RecurrenceFrequency { get; set; }
+        public int MaxRecurrence { get; set; }
+        public DateTime? UpdateTimeStamp { get; set; }
+        /// <summary>What publishing found to warn of (empty where nothing).</summary>
+        public string Warnings { get; set; }
+        public GaldaRelObjectNoteCollection Notes { get; set; }
+
+        private GaldaRelTemplateMemberCollection m_Templates;
+
+        public GaldaRelTemplateMemberCollection Templates
+        {
+            get
+            {
+                if (m_Templates == null)
+                    m_Templates = new GaldaRelTemplateMemberCollection();
+                return m_Templates;
+            }
+            set { m_Templates = value; }
+        }
+
+        /// <summary>Reads the set's templates.</summary>
+        public void FetchChildRecords(ClientDatabaseConnection cdb)
+        {
+            Templates = new GaldaRelTemplateMemberCollection(cdb, Id);
+        }
+
+        /// <summary>Reads the set's templates and the notes kept on it.</summary>
+        public void FetchChildRecords2(ClientDatabaseConnection cdb)
+        {
+            FetchChildRecords(cdb);
+            LoadNotes(cdb);
+        }
+
+        public void LoadNotes(ClientDatabaseConnection cdb)
+        {
+            Notes = new GaldaRelObjectNoteCollection();
+            using (System.Data.IDataReader reader = cdb.Query("SELECT row_id, note_text, created_by, create_timestamp FROM nx_object_note WHERE object_id = @object_id ORDER BY create_timestamp",
+                System.Data.CommandBehavior.Default, new SmartParam("@object_id", Id)))
+            {
+                while (reader.Read())
+                {
+                    GaldaRelObjectNote note = new GaldaRelObjectNote();
+                    note.Id = Convert.ToString(reader.GetValue(0));
+                    note.ObjectId = Id;
+                    note.Text = Convert.ToString(reader.GetValue(1));
+                    note.CreatedBy = Convert.ToString(reader.GetValue(2));
+                    if (!reader.IsDBNull(3))
+                        note.CreateTimeStamp = Convert.ToDateTime(reader.GetValue(3));
+                    Notes.Add(note);
+                }
+            }
+        }
+
+        /// <summary>A copy of the set with its own template list.</summary>
+        public object Clone()
+        {
+            GaldaRelTemplateSet copy = (GaldaRelTemplateSet)MemberwiseClone();
+            copy.m_Templates = new GaldaRelTemplateMemberCollection(Templates);
+            return copy;
+        }
+
+        /// <summary>Sends the set and its templates to the portal (export message TEMPLATE_SET); warnings are kept in Warnings.</summary>
+        public void Publish(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            Warnings = string.Empty;
+            if (Templates.Count == 0)
+                Warnings = "The template set holds no template.";
+            if (!GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "TEMPLATE_SET", NxPracticeId, currentUser))
+                throw new Exception(LastErrorMessage);
+        }
+    }
+}

@@ -1,0 +1,8 @@
+namespace GalraNo.GaldaRel.Interop
+{
+    /// <summary>The person the lookup found.</summary>
+    public interface INGCLookupPerson
+    {
+        string PersonID { get; }
+    }
+}
