@@ -15,7 +15,13 @@ for proj in $(dotnet sln Enterprise.sln list | grep '^tests/' | tr '\\' '/'); do
   name=$(sed -n 's:.*<AssemblyName>\(.*\)</AssemblyName>.*:\1:p' "$proj")
   [ -n "$name" ] || name=$(basename "$proj" | sed 's/\.[cv][sb]proj$//')
   dll="$(dirname "$proj")/bin/Release/net48/$name.dll"
-  timeout 900 $xr mono "$runner" "$dll" -noshadow -nologo -parallel none -xml "TestResults/$name.xml" || status=1
+  # Mono now and then hangs unloading the runner's test AppDomain after the last test: a run cut off by the
+  # timeout is run once more.
+  for attempt in 1 2; do
+    timeout -k 10 300 $xr mono "$runner" "$dll" -noshadow -nologo -parallel none -xml "TestResults/$name.xml"; rc=$?
+    [ $rc -eq 124 ] || [ $rc -eq 137 ] || break
+  done
+  [ $rc -eq 0 ] || status=1
 done
 # The engine's own NUnit tests (part 064), with the NUnit console runner; three tests that need what is not here
 # (a file not in the repository, Windows paths, a logger the library makes optional) are left out by the filter.
