@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using GalraNo.Core;
 using GalraNo.Data;
 
@@ -24,10 +25,12 @@ namespace GalraNo.EMR.Data.Common
         string GetUserLoginName(int userId);
         string GetUserFullName(int userId);
         UserData GetUserData(int userId);
+        List<SecurityGroupData> GetAllUserGroups(string enterpriseId, string practiceId);
+        List<UserData> GetAllUsersPerGroup(int groupId, string providerId, string practiceId);
     }
 
     /// <summary>User look-ups (user_mstr).</summary>
-    public class UserDataAccess : IUserDataAccess
+    public partial class UserDataAccess : IUserDataAccess
     {
         public string GetUserLoginName(int userId)
         {

@@ -63,7 +63,7 @@ namespace GalraNo.EMR.Data.Medication
     }
 
     /// <summary>A medication's state controlled-substance rules.</summary>
-    public class MedStateDeaRegulationsData
+    public class MedStateDeaRegulationsData : IMedMaint_StateDeaRegsModel
     {
         public MedStateDeaRegulationsData(int medId, int stateDeaId)
         {
@@ -75,10 +75,12 @@ namespace GalraNo.EMR.Data.Medication
         public int StateDeaId { get; set; }
         public bool DisableErx { get; set; }
         public bool DisableFax { get; set; }
+        public bool IsModified { get; set; }
+        public bool IsLoadedFromDb { get; set; }
     }
 
     /// <summary>The state controlled-substance rules of medications (med_state_dea_regs).</summary>
-    public class MedStateDeaRegulationsDbHelper
+    public partial class MedStateDeaRegulationsDbHelper : IMedStateDeaRegulationsDbHelper
     {
         private static readonly MedStateDeaRegulationsDbHelper s_instance = new MedStateDeaRegulationsDbHelper();
         public static MedStateDeaRegulationsDbHelper Instance { get { return s_instance; } }
@@ -114,7 +116,8 @@ namespace GalraNo.EMR.Data.Medication
                 return new MedStateDeaRegulationsData(medId, r["state_dea_id"].GetInt32Safe())
                 {
                     DisableErx = r["disable_erx_ind"].GetString() == "Y",
-                    DisableFax = r["disable_fax_ind"].GetString() == "Y"
+                    DisableFax = r["disable_fax_ind"].GetString() == "Y",
+                    IsLoadedFromDb = true
                 };
             }
         }

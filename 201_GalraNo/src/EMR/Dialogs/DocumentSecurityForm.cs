@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using System.Collections;
 using System.Runtime.InteropServices;
 using GalraNo.EMR.Dialogs.Documents;
+using GalraNo.Dialogs;
 
 namespace GalraNo.EMR.Dialogs
 {

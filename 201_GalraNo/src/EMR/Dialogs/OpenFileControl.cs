@@ -4,6 +4,7 @@ using System.Data;
 using System.Windows.Forms;
 using System.Collections;
 using System.IO;
+using GalraNo.Dialogs;
 
 namespace GalraNo.EMR.Dialogs {
     public partial class OpenFileControl : UserControl {

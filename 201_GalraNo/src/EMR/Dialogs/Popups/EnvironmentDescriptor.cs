@@ -6,7 +6,7 @@ using GalraNo.EMR.Data.Link;
 using GalraNo.EMR.Security;
 using GalraNo.EMR.Widget;
 using GalraNo.EMR.PatientInfo;
-using GalraNo.EMR.Data.Medication.DrugInteraction.DrugInteractionProblem;
+using static GalraNo.EMR.Data.Medication.DrugInteraction.DrugInteractionProblem;
 using GalraNo.EMR.Data.Medication.Sig;
 using GalraNo.EMR.Data.Patient;
 using GalraNo.EMR.Dialogs.DrugInteraction.Models;

@@ -41,14 +41,14 @@ namespace GalraNo.EMR.Dialogs.SuppressDUR
             IList<PractSuppressDUR> suppRecs = _service.GetSuppressRecsbyType(_enterprise_id, _practice_id, 1);
 
             //get interactions for med
-            IList<DrugInteraction> recs = _service.GetInteractionsbyMedNameID(medNameIdList);
+            IList<GalraNo.EMR.Data.Medication.DrugInteraction.DrugInteraction> recs = _service.GetInteractionsbyMedNameID(medNameIdList);
            
             // If the service returns nothing, the model keeps its previous list, so the view can
             // show and save interactions from an earlier search.
             MySortableBindingList<Drug2DrugDUR> mylegacy = new MySortableBindingList<Drug2DrugDUR>();
             if (recs != null && recs.Count != 0)
             {
-                foreach (DrugInteraction rec in recs)
+                foreach (GalraNo.EMR.Data.Medication.DrugInteraction.DrugInteraction rec in recs)
                 {
                     Drug2DrugDUR rec2 = new Drug2DrugDUR();
                     rec2.di_code = rec.DrugInteractionCode;

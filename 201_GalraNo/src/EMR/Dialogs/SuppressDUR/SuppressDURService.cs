@@ -240,7 +240,7 @@ namespace GalraNo.EMR.Dialogs.SuppressDUR
         /// </summary>
         /// <param name="medNameIdList"></param>
         /// <returns></returns>
-        public IList<DrugInteraction> GetInteractionsbyMedNameID(List<int> medNameIdList)
+        public IList<GalraNo.EMR.Data.Medication.DrugInteraction.DrugInteraction> GetInteractionsbyMedNameID(List<int> medNameIdList)
         {
             DrugInteractionLoader loader = new DrugInteractionLoader();
 

@@ -5,6 +5,7 @@ using GalraNo.EMR.Dialogs.Medications.Model;
 using GalraNo.EMR.Dialogs.Medications.View;
 using GalraNo.Epm.Shared;
 using IView = GalraNo.EMR.Dialogs.Medications.View.IView;
+using GalraNo.EMR.Dialogs.Medications.Service;
 
 namespace GalraNo.EMR.Dialogs.Medications.Presenter
 {

@@ -6,6 +6,7 @@ using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.Dialogs.Medications.Model;
 using GalraNo.EMR.Dialogs.Medications.View;
 using GalraNo.Epm.Shared;
+using GalraNo.EMR.Dialogs.Medications.Service;
 
 namespace GalraNo.EMR.Dialogs.Medications.Presenter
 {

@@ -1,4 +1,5 @@
 using GalraNo.EMR.Data.Medication;
+using GalraNo.EMR.Dialogs.Medications.Service;
 
 namespace GalraNo.EMR.Dialogs.Medications.View
 {

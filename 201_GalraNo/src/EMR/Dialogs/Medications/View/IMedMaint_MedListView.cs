@@ -1,6 +1,7 @@
 using System.Collections.Generic;
 using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.Dialogs.Medications.Model;
+using GalraNo.EMR.Dialogs.Medications.Service;
 
 namespace GalraNo.EMR.Dialogs.Medications.View
 {

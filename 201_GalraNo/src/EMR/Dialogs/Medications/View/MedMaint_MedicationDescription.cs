@@ -2,7 +2,6 @@
 
 using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.Dialogs.Medications.Model;
-using GalraNo.EMR.Dialogs.Medications.View.EventArgs;
 using GalraNo.EMR.Dialogs.Properties;
 using System;
 using System.Collections.Generic;
