@@ -69,9 +69,33 @@ namespace GalraNo.GaldaRel.Practice
             newGrant.Save(cdb, account);
         }
 
-        public override bool Save(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, NGWebObject currentUser)
+        protected override string SQLExistsStatement(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
         {
-            return true;
+            return "SELECT COUNT(*) FROM portal_enrollments WHERE person_id = @person_id AND site_id = @site_id";
+        }
+
+        protected override GalraNo.Data.SmartParam[] SQLExistsValues(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
+        {
+            return new GalraNo.Data.SmartParam[] { new GalraNo.Data.SmartParam("@person_id", PersonId ?? string.Empty), new GalraNo.Data.SmartParam("@site_id", SiteId ?? string.Empty) };
+        }
+
+        protected override string SQLInsertStatement(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO portal_enrollments (person_id, site_id, nx_practice_id, create_timestamp) VALUES (@person_id, @site_id, @nx_practice_id, @create_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
+        {
+            return "UPDATE portal_enrollments SET nx_practice_id = @nx_practice_id WHERE person_id = @person_id AND site_id = @site_id";
+        }
+
+        protected override GalraNo.Data.SmartParam[] SQLCommonInsertUpdateValues(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            System.Collections.Generic.List<GalraNo.Data.SmartParam> parms = new System.Collections.Generic.List<GalraNo.Data.SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new GalraNo.Data.SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new GalraNo.Data.SmartParam("@site_id", SiteId ?? string.Empty));
+            parms.Add(new GalraNo.Data.SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            return parms.ToArray();
         }
     }
 }

@@ -197,10 +197,10 @@ namespace GalraNo.GaldaRel.Practice
 
         public GaldaRelPatient Patient { get; set; }
 
-        /// <summary>The answer is not kept: its handler acts on it.</summary>
-        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        /// <summary>Not stored: the files give no table of patients' enrolment results. Save answers false with this reason.</summary>
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            return true;
+            throw new NotSupportedException("A patient-driven enrollment result is not stored: no source gives the table of enrollment results.");
         }
     }
 
@@ -213,9 +213,10 @@ namespace GalraNo.GaldaRel.Practice
 
         public string TempResetPasswordURL { get; set; }
 
-        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        /// <summary>Not stored: the files give no table of password resets. Save answers false with this reason.</summary>
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            return true;
+            throw new NotSupportedException("A password reset is not stored: no source gives the table of password resets.");
         }
     }
 
@@ -345,6 +346,7 @@ namespace GalraNo.GaldaRel.Communications
         /// <summary>The assignment a mail's attachment makes for a patient.</summary>
         public GaldaRelCommAssignment(GaldaRelCommAttachment attachment, string patientId)
         {
+            CommunicationId = attachment.CommunicationId;
             AttachmentId = attachment.AttachmentId;
             AttachmentType = attachment.AttachmentType;
             PatientId = patientId;
@@ -361,9 +363,16 @@ namespace GalraNo.GaldaRel.Communications
         /// <summary>The questionnaire state the assignment made.</summary>
         public string AssignmentId { get; set; }
 
-        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        /// <summary>Adds the assignment (table nx_comm_assignment); its caller counts the existing ones first.</summary>
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            return true;
+            return "INSERT INTO nx_comm_assignment (communication_id, patient_id, attachment_id) VALUES (@communication_id, @patient_id, @attachment_id)";
+        }
+
+        protected override SmartParam[] SQLInsertValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return new SmartParam[] { new SmartParam("@communication_id", CommunicationId ?? string.Empty),
+                new SmartParam("@patient_id", PatientId ?? string.Empty), new SmartParam("@attachment_id", AttachmentId ?? string.Empty) };
         }
     }
 
