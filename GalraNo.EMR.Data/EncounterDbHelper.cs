@@ -5,7 +5,7 @@ using GalraNo.Data;
 namespace GalraNo.EMR.Data
 {
     /// <summary>An encounter's id and whether it is locked (patient_encounter).</summary>
-    public class EncounterData
+    public partial class EncounterData
     {
         public string EncId { get; set; }
         public bool Lock { get; set; }

@@ -26,7 +26,7 @@ namespace GalraNo.EMR.Data.Medication
     }
 
     /// <summary>The defaults of a prescription of a medication.</summary>
-    public class MedicationDefaults
+    public partial class MedicationDefaults
     {
         public string DefaultSig { get; set; }
         public string Quantity { get; set; }
@@ -36,7 +36,7 @@ namespace GalraNo.EMR.Data.Medication
     }
 
     /// <summary>Medication defaults (med_defaults, one row per default type, medication and enterprise).</summary>
-    public class MedicationDefaultsDbHelper
+    public partial class MedicationDefaultsDbHelper
     {
         private static readonly MedicationDefaultsDbHelper s_instance = new MedicationDefaultsDbHelper();
         public static MedicationDefaultsDbHelper Instance { get { return s_instance; } }

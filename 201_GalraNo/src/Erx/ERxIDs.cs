@@ -26,7 +26,7 @@ namespace GalraNo.Erx
 		/// Appends without clearing first; call Clear before reloading or entries from the previous
 		/// party remain.
 		/// </summary>
-		public void SetIDs(Data.IdentificationCollection ids)
+		public void SetIDs(System.Collections.Generic.List<Data.Identification> ids)
 		{
 			foreach (Data.Identification id in ids)
 			{

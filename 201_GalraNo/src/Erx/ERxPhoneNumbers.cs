@@ -26,7 +26,7 @@ namespace GalraNo.Erx
 		/// Appends without clearing first; call Clear before reloading or entries from the previous
 		/// party remain.
 		/// </summary>
-		public void SetNumbers(Data.ContactNumberCollection numbers)
+		public void SetNumbers(System.Collections.Generic.List<Data.ContactNumber> numbers)
 		{
 			foreach (Data.ContactNumber number in numbers)
 			{

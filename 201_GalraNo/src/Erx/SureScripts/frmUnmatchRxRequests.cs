@@ -4,7 +4,6 @@ using System.Windows.Forms;
 using System.Drawing;
 using GalraNo.Controls;
 using GalraNo.Erx.Data;
-using GalraNo.Utility;
 using GalraNo.Shared.PersonLookup;
 using GalraNo.Erx;
 using GalraNo.ODBC;

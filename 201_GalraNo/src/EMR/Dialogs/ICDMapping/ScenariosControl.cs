@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using GalraNo.EMR.Data;
+using GalraNo.EMR.Dialogs.ProcedureChargeMapping;
 using System.Drawing;
 
 namespace GalraNo.EMR.Dialogs.ICDMapping
@@ -44,7 +45,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                     tableLayoutPanel1.RowCount++;
                     // create UI
 
-                    ScenarioControl sc = new ScenarioControl();
+                    ICD10ScenarioControl sc = new ICD10ScenarioControl();
                     sc.Dock = DockStyle.Fill;
                     // Rows alternate White and Ivory by zero-based row index; the check handler
                     // repaints with the same rule.
@@ -142,7 +143,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                     // is checked.
                     for( int isc = 0; isc < tableLayoutPanel1.Controls.Count; isc++ )
                     {
-                        ScenarioControl sc = ( ScenarioControl )tableLayoutPanel1.Controls[ isc ];
+                        ICD10ScenarioControl sc = ( ICD10ScenarioControl )tableLayoutPanel1.Controls[ isc ];
                         if( sc.Checked )
                         {
                             iRet = isc;
@@ -159,17 +160,17 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
         }
 
         // checked scenario
-        public ScenarioControl GetScenarioByIndex( int index )
+        public ICD10ScenarioControl GetScenarioByIndex( int index )
 
         {
-            ScenarioControl sc = null;
+            ICD10ScenarioControl sc = null;
             try
             {
                 // The index argument is ignored; the checked scenario is returned, or null if
                 // none.
                 if( Selected != -1 )
                 {
-                    sc = ( ScenarioControl ) tableLayoutPanel1.Controls[ Selected ];
+                    sc = ( ICD10ScenarioControl ) tableLayoutPanel1.Controls[ Selected ];
                 }
             }
             catch( Exception eEx )
@@ -194,7 +195,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                 m_bInCheckHandler = true;
                 for (int isc = 0; isc < tableLayoutPanel1.Controls.Count; isc++)
                 {
-                    ScenarioControl sc = (ScenarioControl)tableLayoutPanel1.Controls[isc];
+                    ICD10ScenarioControl sc = (ICD10ScenarioControl)tableLayoutPanel1.Controls[isc];
                     // All code lists are disabled and colors reset before the loop below enables
                     // and highlights the right ones.
                     sc.flowLayoutPanel1.Enabled = false; 
@@ -202,7 +203,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                 }
 
                 // check of checked one is disabled if new one become checked
-                foreach( ScenarioControl sc in tableLayoutPanel1.Controls )
+                foreach( ICD10ScenarioControl sc in tableLayoutPanel1.Controls )
                 {
                     // Scenarios are matched by ScenarioText against the sender's checkbox text, so
                     // titles must be unique; tableLayoutPanel1_ControlAdded numbers them "Scenario
@@ -240,7 +241,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
         {
             // Detaches the check handlers so the child controls hold no reference back to this
             // one.
-            foreach( ScenarioControl sc in tableLayoutPanel1.Controls )
+            foreach( ICD10ScenarioControl sc in tableLayoutPanel1.Controls )
             {
                 if( sc != null )
                     sc.ckScenario.CheckedChanged -= new EventHandler( ckScenario_CheckedChanged );
@@ -252,7 +253,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
         {
             try
             {
-                ScenarioControl sc = ( ScenarioControl ) e.Control;
+                ICD10ScenarioControl sc = ( ICD10ScenarioControl ) e.Control;
                 // Title numbers follow insertion order, so the n-th added scenario is "Scenario
                 // n".
                 sc.ScenarioText = String.Format( "Scenario {0}", tableLayoutPanel1.Controls.Count );

@@ -89,7 +89,7 @@ namespace GalraNo.EMR.Dialogs.Popups
             }
             this.Close();
         }
-        public bool Easy_Load(GalraNo.Erx.DrugAllergy da)
+        public bool Easy_Load(GalraNo.EMR.Dialogs.DrugAllergy da)
         {
             bool b = false;
             // Passed by ref, so the dialog may replace the caller's allergy object.

@@ -138,8 +138,8 @@ namespace GalraNo.EMR.Dialogs.ProcedureChargeMapping
 
                                 EncIcdMapping mapping = new EncIcdMapping();
                                 mapping.EncId = EncId;
-                                mapping.Icd9 = ICDItems[index].ICD9_Id;
-                                mapping.Icd10 = ICDItems[index].ICD10_Id;
+                                mapping.Icd9_Id = ICDItems[index].ICD9_Id;
+                                mapping.Icd10_Id = ICDItems[index].ICD10_Id;
                                 mapping.UserId = UserId;
                                 var mappingHelper = new EncIcdMappingHelper();
                                 mappingHelper.SaveMapping(mapping);
@@ -218,7 +218,7 @@ namespace GalraNo.EMR.Dialogs.ProcedureChargeMapping
                                         // push later diagnoses into the overflow list.
                                         newICdItem.ICD9_Id = oDiagnosisData.Icd9cmCodeId;
                                         newICdItem.ICD9_Description = oDiagnosisData.Description;
-                                        newICdItem.ICD10_Id = mappings[0].Icd10;
+                                        newICdItem.ICD10_Id = mappings[0].Icd10_Id;
                                         newICdItem.ICD10_Description = string.Empty;
 
                                         if (!AddToEmptySlot(newICdItem, sourceICDItems))

@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using GalraNo.EMR.Data.Medication;
+using GalraNo.EMR.Dialogs.Medications.Service;
 
 namespace GalraNo.EMR.Dialogs.Medications.Model
 {

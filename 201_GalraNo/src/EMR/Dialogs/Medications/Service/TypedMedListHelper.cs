@@ -11,7 +11,7 @@ namespace GalraNo.EMR.Dialogs.Medications.Service
     /// Turns a list type into the matching data-access calls, so callers work with a
     /// MedListTypeEnum and a string ID alone.
     /// </summary>
-    public class TypedMedListHelper
+    public partial class TypedMedListHelper
     {
         /// <summary>
         /// Returns an empty list for a type with no case here. What sSearchString matches is left

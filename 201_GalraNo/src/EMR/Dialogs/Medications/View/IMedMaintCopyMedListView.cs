@@ -11,6 +11,6 @@ namespace GalraNo.EMR.Dialogs.Medications.View
         MedListTypeEnum ListType { get; }
 
         void SetListOwnerSearchedStrings(System.Collections.Generic.List<string> lst);
-        void UpdateListOwnerSearchResults(System.Collections.Generic.List<GalraNo.EMR.Data.Medication.IMedicationListOwner> lst);
+        void UpdateListOwnerSearchResults(System.Collections.Generic.List<GalraNo.EMR.Dialogs.Medications.Service.IMedicationListOwner> lst);
     }
 }
