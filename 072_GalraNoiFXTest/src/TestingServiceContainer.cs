@@ -1,6 +1,7 @@
 using System;
 using System.Reflection;
 using GalraNo.iFX.Server.Core;
+using GalraNo.PatientPortal.Common.DI;
 using StructureMap;
 using StructureMap.Configuration.DSL;
 using StructureMap.Pipeline;

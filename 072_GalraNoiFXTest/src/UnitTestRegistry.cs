@@ -46,8 +46,8 @@ namespace GalraNo.iFX.Test {
 
             //scan type for any types that are marked with ServiceBehaviorAttribute and its derivatives
             Scan( scanner => {
-                // No assembly is added here, so this scanner only sees assemblies added by other
-                // scan calls on the same registry.
+                // The same assemblies as the testing container scans for registries.
+                scanner.AssembliesFromApplicationBaseDirectory( RootServiceContainer.GalraNoAssemblies );
                 scanner.With( new Scanner( inProcessClientFactory ) );
             } );
         }
@@ -74,9 +74,14 @@ namespace GalraNo.iFX.Test {
             }
             #region IRegistrationConvention Members
 
+            void IRegistrationConvention.ScanTypes( StructureMap.Graph.Scanning.TypeSet types, Registry registry ) {
+                foreach( Type type in types.AllTypes( ) )
+                    Process( type, registry );
+            }
+
             /// <param name="type"></param>
             /// <param name="registry"></param>
-            void IRegistrationConvention.Process( Type type, Registry registry ) {
+            private void Process( Type type, Registry registry ) {
                 // A type can carry both attributes; the intranet check runs first, so the intranet
                 // attribute wins.
                 bool isProService = type.GetCustomAttributes( false ).OfType<IntranetServiceBehaviorAttribute>( ).FirstOrDefault( ) != null;

@@ -45,7 +45,18 @@ namespace GalraNo.PatientPortal.Common.DI
             Scan(scanner =>
             {
                 scanner.Convention<Scanner>();
+                scanner.Include(IncludeType);
                 scanner.TheCallingAssembly();
+            });
+        }
+
+        public AbstractClassConventionRegistry(Assembly assembly)
+        {
+            Scan(scanner =>
+            {
+                scanner.Convention<Scanner>();
+                scanner.Include(IncludeType);
+                scanner.Assembly(assembly);
             });
         }
 
@@ -54,6 +65,7 @@ namespace GalraNo.PatientPortal.Common.DI
             Scan(scanner =>
             {
                 scanner.Convention<Scanner>();
+                scanner.Include(IncludeType);
                 scanner.TheCallingAssembly();
                 foreach(var asm in additionalAssemblies)
                     scanner.Assembly(asm);

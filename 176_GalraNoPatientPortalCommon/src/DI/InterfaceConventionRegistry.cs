@@ -18,6 +18,17 @@ namespace GalraNo.PatientPortal.Common.DI
             Scan(ScanAssemblies);
         }
 
+        /// <summary>The same mapping over the one assembly given.</summary>
+        public InterfaceConventionRegistry(Assembly assembly)
+        {
+            Scan(scanner =>
+            {
+                scanner.Assembly(assembly);
+                scanner.Exclude(t => !IncludeType(t));
+                scanner.WithDefaultConventions();
+            });
+        }
+
         private bool IncludeType(Type t)
         {
             bool isIntSvc = t.GetCustomAttributes(true).Count(x => x is IntranetServiceBehaviorAttribute) > 0;
