@@ -26,9 +26,9 @@ namespace ImageGear.TWAIN {
 		/// Sets the fixed point number from a double value.
 		/// </summary>
 		public void FromDouble(double value) {
-			// Scales by 2^16 and adds 0.5 before truncating. For example, 1.5 gives 98304, which
-			// splits into Whole 1 and Frac 32768.
-			int temp = (int)(value * 65536d + 0.5);
+			// Scales by 2^16 and rounds half away from zero (the cast truncates towards zero). For
+			// example, 1.5 gives 98304, which splits into Whole 1 and Frac 32768.
+			int temp = (int)(value * 65536d + (value < 0 ? -0.5 : 0.5));
 			// The arithmetic shift keeps the sign in the whole part. For example, -0.5 gives
 			// -32768, which splits into Whole -1 and Frac 32768, and that reads back as -1 + 0.5.
 			Whole = (short)(temp >> 16);

@@ -6,6 +6,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Processing;
 using ImageGear.TWAIN.Util;
+using App.Metadata;
 
 namespace ImageGear.TWAIN
 {
@@ -227,11 +228,11 @@ namespace ImageGear.TWAIN
         {
             // Licensing is checked before any TWAIN work. An unlicensed build throws here, so no
             // instance ever exists without a license.
-            ImGearLicense.Validate((ImGearLicenseFeature)(ImGearLicenseFeature.TWAIN), 10);
-            Boolean twLicensed = ImGearLicense.HasTWAINLicense();
+            ImGearLicense.ApplyFeatureLimit((ImGearLicenseFeature)(ImGearLicenseFeature.TWAIN), 10);
+            Boolean twLicensed = ImGearLicense.IsLicensed();
             if (twLicensed == false)
             {
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.LICENSE_EMPTY, "TWAIN is not licensed.");
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.NOT_LICENSED, "TWAIN is not licensed.");
             }
             try
             {
@@ -248,7 +249,7 @@ namespace ImageGear.TWAIN
             // name, an UNDEFINED format and a single-page naming rule.
             m_ScanPagesParams = new IGScanPagesParams();
             m_ScanPagesParams.FileName = string.Empty;
-            m_ScanPagesParams.FileFormat = ImGearFormats.UNDEFINED;
+            m_ScanPagesParams.FileFormat = ImGearFormats.UNKNOWN;
             m_ScanPagesParams.MultiPageScan = false;
         } // ImGearTWAIN()
 
@@ -436,9 +437,9 @@ namespace ImageGear.TWAIN
                     ProcessReturnCode(retCode, "Cannot retrieve first Data Source.");
                     // GETFIRST must succeed. With no sources installed, ProcessReturnCode throws
                     // instead of returning an empty collection.
-                    int nIndex = dataSources.Source.Add(srcDSInfo.ProductName);
+                    int nIndex = dataSources.m_Sources.Add(srcDSInfo.ProductName);
                     if( strDefDS == srcDSInfo.ProductName )
-                        dataSources.DefaultSourceIndex = nIndex;
+                        dataSources.m_DefaultIndex = nIndex;
 
                     while (true)
                     {
@@ -452,14 +453,14 @@ namespace ImageGear.TWAIN
                             break;
                         }
                         ProcessReturnCode(retCode, "Cannot retrieve next Data Source.");
-                        nIndex = dataSources.Source.Add(srcDSInfo.ProductName);
+                        nIndex = dataSources.m_Sources.Add(srcDSInfo.ProductName);
                         if (strDefDS == srcDSInfo.ProductName)
-                            dataSources.DefaultSourceIndex = nIndex;
+                            dataSources.m_DefaultIndex = nIndex;
                     }
                 }
                 finally
                 {
-                    if (!bDSMIsOpenedPreviously)
+                    if (!bDSMIsOpenedPreviously && m_bDSMIsOpened)
                         CloseDataSourceManager();
                 }
 
@@ -568,7 +569,7 @@ namespace ImageGear.TWAIN
                 // Only the four standard container types are wrapped. Any other value throws
                 // instead of returning null.
                 default:
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                         "Capability container type is not supported.");
                     break;
             }
@@ -592,7 +593,7 @@ namespace ImageGear.TWAIN
             if ( message != ImGearMessages.SET && message != ImGearMessages.RESET )
                 ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.NULL_POINTER);
 
-            TW_CAPABILITY twCapInfo = capability.CAP;
+            TW_CAPABILITY twCapInfo = capability._cap;
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, ref m_srcDSInfo,
                 IGDataGroups.CONTROL, IGDataArgumentType.CAPABILITY, message,
                 ref twCapInfo);
@@ -611,7 +612,7 @@ namespace ImageGear.TWAIN
                         capability.ID.ToString() );
                     if( strCondDesc != null )
                         reason += " " + strCondDesc;
-                    ImGearWarning.Add((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR, reason);
+                    ImGearWarning.Warning((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE, reason);
                 }
             }
         } // SetCapability()
@@ -633,10 +634,10 @@ namespace ImageGear.TWAIN
                                           ref twImageLayout);
             ProcessReturnCode(retCode, "Cannot get image layout.");
 
-            imageLayout.Left = twImageLayout.Frame.Left.Fix64Value;
-            imageLayout.Top = twImageLayout.Frame.Top.Fix64Value;
-            imageLayout.Right = twImageLayout.Frame.Right.Fix64Value;
-            imageLayout.Bottom = twImageLayout.Frame.Bottom.Fix64Value;
+            imageLayout.Left = twImageLayout.Frame.Left.ToDouble();
+            imageLayout.Top = twImageLayout.Frame.Top.ToDouble();
+            imageLayout.Right = twImageLayout.Frame.Right.ToDouble();
+            imageLayout.Bottom = twImageLayout.Frame.Bottom.ToDouble();
 
             return imageLayout;
         } // GetImageLayout()
@@ -661,10 +662,10 @@ namespace ImageGear.TWAIN
             twImageLayout.DocumentNumber = 1;
             twImageLayout.PageNumber = 1;
             twImageLayout.FrameNumber = 1;
-            twImageLayout.Frame.Left.Fix64Value = imageLayout.Left;
-            twImageLayout.Frame.Top.Fix64Value = imageLayout.Top;
-            twImageLayout.Frame.Right.Fix64Value = imageLayout.Right;
-            twImageLayout.Frame.Bottom.Fix64Value = imageLayout.Bottom;
+            twImageLayout.Frame.Left.FromDouble(imageLayout.Left);
+            twImageLayout.Frame.Top.FromDouble(imageLayout.Top);
+            twImageLayout.Frame.Right.FromDouble(imageLayout.Right);
+            twImageLayout.Frame.Bottom.FromDouble(imageLayout.Bottom);
 
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, ref m_srcDSInfo,
                 IGDataGroups.IMAGE, IGDataArgumentType.IMAGELAYOUT, IGMessages.SET,
@@ -683,7 +684,7 @@ namespace ImageGear.TWAIN
             // Capabilities can only be negotiated while the source is open but not yet enabled, so
             // the open check comes first and the capability sets come before EnableDataSource.
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             // Set these things to their minimums to that we only get the one page.
@@ -726,7 +727,7 @@ namespace ImageGear.TWAIN
         public ImGearDocument AcquireToDoc(int pageCount)
         {
             if( ! m_bDSIsOpened )
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             // Feeder and autofeed are turned on so that the source can deliver several pages in
@@ -765,7 +766,7 @@ namespace ImageGear.TWAIN
         public void Acquire(int pageCount)
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             ImGearCapOneValue capFeedEnabled = new ImGearCapOneValue(ImGearCapabilities.CAP_FEEDERENABLED);
@@ -794,14 +795,14 @@ namespace ImageGear.TWAIN
         public void AcquireToFile(string fileName, int pageCount, ImGearSavingFormats fileFormat, bool savePagesSeparately)
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
 
             m_ScanPagesParams.FileName = fileName;
             // Only the low 16 bits of the saving format are kept, because they carry the base file
             // format. For example, a saving value whose low word is the TIFF format id maps to
-            // ImGearFormats.TIFF.
+            // ImGearFormats.TIF.
             m_ScanPagesParams.FileFormat = (ImGearFormats)(int)(fileFormat & (ImGearSavingFormats)(0xFFFF));
             // MultiPageScan switches GetImageFileName from a single fixed name to per-page names
             // when pages are saved separately.
@@ -826,9 +827,9 @@ namespace ImageGear.TWAIN
                     else
                         mode = IGStreamMode.CREATE;
 
-                    using (ImGearStream stream = ImGearStream.CreateFromFileName( filename, mode, IGStreamAccess.READ_WRITE, IGStreamShare.READ))
+                    using (EndianStream stream = EndianStream.OpenFile( filename, mode, IGStreamAccess.READWRITE, IGStreamShare.READ))
                     {
-                        ImGearFileFormats.SaveImageToStream(document.Pages[i], stream, i,
+                        ImGearFileFormats.WritePage(document.Pages[i], stream, i,
                             ImGearSavingModes.SaveSingleImage, fileFormat);
                     }
                 }
@@ -838,7 +839,7 @@ namespace ImageGear.TWAIN
                 // The scan parameters are always reset, even when acquisition throws, so that
                 // later Acquire calls fall back to ImageFileName naming.
                 m_ScanPagesParams.FileName = string.Empty;
-                m_ScanPagesParams.FileFormat = ImGearFormats.UNDEFINED;
+                m_ScanPagesParams.FileFormat = ImGearFormats.UNKNOWN;
                 m_ScanPagesParams.MultiPageScan = false;
             }
         }
@@ -856,7 +857,7 @@ namespace ImageGear.TWAIN
             // CAP_FILESYSTEM, which is not checked here, so an unsupporting source fails through
             // ProcessReturnCode.
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             TW_FILESYSTEM twFileSystem = new TW_FILESYSTEM();
@@ -881,7 +882,7 @@ namespace ImageGear.TWAIN
             bool recursive)
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             TW_FILESYSTEM twFileSystem = new TW_FILESYSTEM();
@@ -906,7 +907,7 @@ namespace ImageGear.TWAIN
         public void CreateDirectory(string directoryName)
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             TW_FILESYSTEM twFileSystem = new TW_FILESYSTEM();
@@ -933,7 +934,7 @@ namespace ImageGear.TWAIN
         public void DeleteFile(string fileName, bool recursive)
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             TW_FILESYSTEM twFileSystem = new TW_FILESYSTEM();
@@ -959,7 +960,7 @@ namespace ImageGear.TWAIN
         public void FormatMedia(string deviceName)
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             TW_FILESYSTEM twFileSystem = new TW_FILESYSTEM();
@@ -981,7 +982,7 @@ namespace ImageGear.TWAIN
         public void RenameFile(string oldName, string newName)
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             TW_FILESYSTEM twFileSystem = new TW_FILESYSTEM();
@@ -1003,17 +1004,17 @@ namespace ImageGear.TWAIN
         public ImGearFileInfo GetFileInfo(string fileName)
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             ImGearFileInfo fileInfo = new ImGearFileInfo();
 
             // The same ImGearFileInfo structure is both the request (InputName) and the reply,
             // because the source fills its FILESYSTEM in place.
-            fileInfo.FILESYSTEM.InputName = fileName;
+            fileInfo.m_info.InputName = fileName;
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, ref m_srcDSInfo,
                 IGDataGroups.CONTROL, IGDataArgumentType.FILESYSTEM, IGMessages.GETFILEINFO,
-                ref fileInfo.FILESYSTEM);
+                ref fileInfo.m_info);
             ProcessReturnCode(retCode, string.Format("Cannot retrieve information about file \"{0}\".",
                 fileName));
 
@@ -1026,7 +1027,7 @@ namespace ImageGear.TWAIN
         public ImGearFileInfo GetFirstFile()
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             ImGearFileInfo fileInfo = new ImGearFileInfo();
@@ -1035,7 +1036,7 @@ namespace ImageGear.TWAIN
             // GetNextFile and CloseFile.
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, ref m_srcDSInfo,
                 IGDataGroups.CONTROL, IGDataArgumentType.FILESYSTEM, IGMessages.GETFIRSTFILE,
-                ref fileInfo.FILESYSTEM);
+                ref fileInfo.m_info);
             ProcessReturnCode(retCode, "Cannot retrieve information about first file.");
 
             return fileInfo;
@@ -1051,14 +1052,14 @@ namespace ImageGear.TWAIN
                 ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.NULL_POINTER);
 
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             // The structure is passed by reference, so the caller's object is updated in place.
             // The end of the listing surfaces as an error from ProcessReturnCode.
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, ref m_srcDSInfo,
                 IGDataGroups.CONTROL, IGDataArgumentType.FILESYSTEM, IGMessages.GETNEXTFILE,
-                ref fileInfo.FILESYSTEM);
+                ref fileInfo.m_info);
             ProcessReturnCode(retCode, "Cannot retrieve information about next file.");
         } // GetNextFile()
 
@@ -1072,12 +1073,12 @@ namespace ImageGear.TWAIN
                 ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.NULL_POINTER);
 
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, ref m_srcDSInfo,
                 IGDataGroups.CONTROL, IGDataArgumentType.FILESYSTEM, IGMessages.CLOSEFILE,
-                ref fileInfo.FILESYSTEM);
+                ref fileInfo.m_info);
             ProcessReturnCode(retCode, "Cannot close file.");
         } // CloseFile()
 
@@ -1088,7 +1089,7 @@ namespace ImageGear.TWAIN
         public ImGearPage GetCurrentImage()
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             // The source is enabled without UI and scanning starts directly, without the message
@@ -1117,13 +1118,13 @@ namespace ImageGear.TWAIN
         public void ShowSourceUI()
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             // UI-only mode is an optional capability, so this checks first and fails with a clear
             // message instead of a protocol error.
             if (!GetBoolCap(ImGearCapabilities.CAP_ENABLEDSUIONLY))
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "CAP_ENABLEDSUIONLY is not supported!");
 
             EnableDataSourceUIOnly();
@@ -1140,13 +1141,13 @@ namespace ImageGear.TWAIN
         public void LoadCustomDSData( string fileName )
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             // Custom data is opaque to this class. The bytes are stored exactly as the source
             // produced them, which is why loading and saving go through the same capability check.
             if( !GetBoolCap(ImGearCapabilities.CAP_CUSTOMDSDATA) )
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "CAP_CUSTOMDSDATA is not supported!");
 
             IGReturnCodes retCode = IGReturnCodes.FAILURE;
@@ -1169,7 +1170,7 @@ namespace ImageGear.TWAIN
             }
             catch
             {
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Error reading Custom DS Data from file " + fileName);
             }
 
@@ -1179,7 +1180,7 @@ namespace ImageGear.TWAIN
                 customData.InfoData = Marshal.AllocHGlobal(customData.InfoLength);
                 IntPtr lockedData = GlobalLock(customData.InfoData);
                 if( lockedData == IntPtr.Zero )
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR, "Cannot lock Custom DS Data.");
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE, "Cannot lock Custom DS Data.");
                 Marshal.Copy(dsData, 0, lockedData, customData.InfoLength);
 
                 retCode = TWDLL_Entry(ref m_srcDSMInfo, ref m_srcDSInfo,
@@ -1193,7 +1194,7 @@ namespace ImageGear.TWAIN
             }
             catch
             {
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Error setting Custom DS Data");
             }
             finally
@@ -1210,11 +1211,11 @@ namespace ImageGear.TWAIN
         public void SaveCustomDSData( string fileName )
         {
             if ( !m_bDSIsOpened )
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             if ( !GetBoolCap(ImGearCapabilities.CAP_CUSTOMDSDATA) )
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "CAP_CUSTOMDSDATA is not supported!");
 
             IGReturnCodes retCode = IGReturnCodes.FAILURE;
@@ -1234,14 +1235,14 @@ namespace ImageGear.TWAIN
                 dsData = new byte[customData.InfoLength];
                 IntPtr lockedData = GlobalLock(customData.InfoData);
                 if (lockedData == IntPtr.Zero)
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR, "Cannot lock Custom DS Data.");
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE, "Cannot lock Custom DS Data.");
                 Marshal.Copy(lockedData, dsData, 0, customData.InfoLength);
 
                 GlobalUnlock(customData.InfoData);
             }
             catch
             {
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Error obtaining Custom DS Data");
             }
             finally
@@ -1265,7 +1266,7 @@ namespace ImageGear.TWAIN
             }
             catch
             {
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Error writing Custom DS Data to file " + fileName);
             }
         } // SaveCustomDSData()
@@ -1283,20 +1284,20 @@ namespace ImageGear.TWAIN
 
             switch (format)
             {
-                case (ImGearFormats.TIFF):
+                case (ImGearFormats.TIF):
                     twainFormat = IGTwainFileFormats.TIFF;
                     break;
                 case (ImGearFormats.BMP):
                     twainFormat = IGTwainFileFormats.BMP;
                     break;
-                case (ImGearFormats.JPEG):
+                case (ImGearFormats.JPG):
                     twainFormat = IGTwainFileFormats.JFIF;
                     break;
                 case (ImGearFormats.PNG):
                     twainFormat = IGTwainFileFormats.PNG;
                     break;
                 default:
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                         "File format is not supported.", (int)format);
                     break;
             }
@@ -1316,18 +1317,18 @@ namespace ImageGear.TWAIN
             switch (format)
             {
                 case (IGTwainFileFormats.TIFF):
-                    imgearFormat = ImGearFormats.TIFF;
+                    imgearFormat = ImGearFormats.TIF;
                     break;
                 case (IGTwainFileFormats.BMP):
                     imgearFormat = ImGearFormats.BMP;
                     break;
                 case (IGTwainFileFormats.JFIF):
-                    imgearFormat = ImGearFormats.JPEG;
+                    imgearFormat = ImGearFormats.JPG;
                     break;
                 // Both single-page and multi-page TIFF map to one TIFF format, so this mapping
                 // cannot be reversed exactly.
                 case (IGTwainFileFormats.TIFFMULTI):
-                    imgearFormat = ImGearFormats.TIFF;
+                    imgearFormat = ImGearFormats.TIF;
                     break;
                 case (IGTwainFileFormats.PNG):
                     imgearFormat = ImGearFormats.PNG;
@@ -1335,7 +1336,7 @@ namespace ImageGear.TWAIN
                 default:
                     // Unknown formats become UNDEFINED instead of throwing. GetImageFileName then
                     // finds no extension and uses "img".
-                    imgearFormat = ImGearFormats.UNDEFINED;
+                    imgearFormat = ImGearFormats.UNKNOWN;
                     break;
             }
 
@@ -1356,19 +1357,19 @@ namespace ImageGear.TWAIN
                 case (ImGearCompressions.NONE):
                     twainFormat = IGTwainCompressions.NONE;
                     break;
-                case (ImGearCompressions.PACKBITS):
+                case (ImGearCompressions.PACKED_BITS):
                     twainFormat = IGTwainCompressions.PACKBITS;
                     break;
-                case (ImGearCompressions.G31D):
+                case (ImGearCompressions.HUFFMAN):
                     twainFormat = IGTwainCompressions.GROUP31D;
                     break;
-                case (ImGearCompressions.G31DEOL):
+                case (ImGearCompressions.CCITT_G3):
                     twainFormat = IGTwainCompressions.GROUP31DEOL;
                     break;
-                case (ImGearCompressions.G32D):
+                case (ImGearCompressions.CCITT_G32D):
                     twainFormat = IGTwainCompressions.GROUP32D;
                     break;
-                case (ImGearCompressions.G4):
+                case (ImGearCompressions.CCITT_G4):
                     twainFormat = IGTwainCompressions.GROUP4;
                     break;
                 case (ImGearCompressions.JPEG):
@@ -1377,14 +1378,14 @@ namespace ImageGear.TWAIN
                 case (ImGearCompressions.LZW):
                     twainFormat = IGTwainCompressions.LZW;
                     break;
-                case (ImGearCompressions.PNG):
+                case (ImGearCompressions.DEFLATE):
                     twainFormat = IGTwainCompressions.PNG;
                     break;
-                case (ImGearCompressions.RLE8):
+                case (ImGearCompressions.RLE):
                     twainFormat = IGTwainCompressions.RLE8;
                     break;
                 default:
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                         "Compression is not supported.", (int)format);
                     break;
             }
@@ -1407,19 +1408,19 @@ namespace ImageGear.TWAIN
                     imgearFormat = ImGearCompressions.NONE;
                     break;
                 case (IGTwainCompressions.PACKBITS):
-                    imgearFormat = ImGearCompressions.PACKBITS;
+                    imgearFormat = ImGearCompressions.PACKED_BITS;
                     break;
                 case (IGTwainCompressions.GROUP31D):
-                    imgearFormat = ImGearCompressions.G31D;
+                    imgearFormat = ImGearCompressions.HUFFMAN;
                     break;
                 case (IGTwainCompressions.GROUP31DEOL):
-                    imgearFormat = ImGearCompressions.G31DEOL;
+                    imgearFormat = ImGearCompressions.CCITT_G3;
                     break;
                 case (IGTwainCompressions.GROUP32D):
-                    imgearFormat = ImGearCompressions.G32D;
+                    imgearFormat = ImGearCompressions.CCITT_G32D;
                     break;
                 case (IGTwainCompressions.GROUP4):
-                    imgearFormat = ImGearCompressions.G4;
+                    imgearFormat = ImGearCompressions.CCITT_G4;
                     break;
                 case (IGTwainCompressions.JPEG):
                     imgearFormat = ImGearCompressions.JPEG;
@@ -1428,16 +1429,16 @@ namespace ImageGear.TWAIN
                     imgearFormat = ImGearCompressions.LZW;
                     break;
                 case (IGTwainCompressions.PNG):
-                    imgearFormat = ImGearCompressions.PNG;
+                    imgearFormat = ImGearCompressions.DEFLATE;
                     break;
                 // RLE4 has no counterpart of its own and is reported as RLE8. A round trip through
                 // ImGearCompressionToTWAINCompression therefore yields RLE8.
                 case (IGTwainCompressions.RLE4):
                 case (IGTwainCompressions.RLE8):
-                    imgearFormat = ImGearCompressions.RLE8;
+                    imgearFormat = ImGearCompressions.RLE;
                     break;
                 default:
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                         "Compression is not supported.", (int)format);
                     break;
             }
@@ -1454,7 +1455,7 @@ namespace ImageGear.TWAIN
         private void OpenDataSourceManager()
         {
             if (m_bDSMIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source Manager is already open.");
 
             // Id 0 asks the manager to assign a fresh identity. It is written back by MSG_OPENDSM
@@ -1493,7 +1494,7 @@ namespace ImageGear.TWAIN
                         m_bDSMIsOpened = true;
                     break;
                 default:
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR, "Cannot open Data Source Manager.");
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE, "Cannot open Data Source Manager.");
                     break;
             }
         } // OpenDataSourceManager()
@@ -1504,13 +1505,13 @@ namespace ImageGear.TWAIN
         private void CloseDataSourceManager()
         {
             if (!m_bDSMIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source Manager is already closed.");
 
             // A source must be closed first, because TWAIN does not allow closing the manager
             // while a source session is still active.
             if (m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is open.");
 
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, IntPtr.Zero,
@@ -1554,7 +1555,7 @@ namespace ImageGear.TWAIN
                 // never opens some other source.
                 if( retCode == IGReturnCodes.ENDOFLIST )
                 {
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR, "Unable to find the specified Data Source.");
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE, "Unable to find the specified Data Source.");
                 }
 
                 ProcessReturnCode(retCode, "Cannot retrieve next Data Source.");
@@ -1571,11 +1572,11 @@ namespace ImageGear.TWAIN
         private void OpenDataSource()
         {
             if (!m_bDSMIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source Manager is not open.");
 
             if (m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is already open.");
 
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, IntPtr.Zero,
@@ -1595,7 +1596,7 @@ namespace ImageGear.TWAIN
         private void CloseDataSource()
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is already closed.");
 
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, IntPtr.Zero,
@@ -1615,11 +1616,11 @@ namespace ImageGear.TWAIN
         private void EnableDataSource(bool showUI)
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             if (m_bDSIsEnabled)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is already enabled.");
 
             IGReturnCodes retCode = IGReturnCodes.FAILURE;
@@ -1657,7 +1658,7 @@ namespace ImageGear.TWAIN
         private void DisableDataSource()
         {
             if (!m_bDSIsEnabled)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is already disabled.");
 
             IGReturnCodes retCode = TWDLL_Entry(ref m_srcDSMInfo, ref m_srcDSInfo,
@@ -1677,11 +1678,11 @@ namespace ImageGear.TWAIN
         private void EnableDataSourceUIOnly()
         {
             if (!m_bDSIsOpened)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is not open.");
 
             if (m_bDSIsEnabled)
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Data Source is already enabled.");
 
             IGReturnCodes retCode = IGReturnCodes.FAILURE;
@@ -1730,7 +1731,7 @@ namespace ImageGear.TWAIN
 			// callers can tell it apart from a general failure.
 			if( retCode == IGReturnCodes.CANCEL )
 			{
-				ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_CANCELLING, "User canceled selection of Source.");
+				ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_OPERATION_CANCELED, "User canceled selection of Source.");
 			}
 
 			ProcessReturnCode( retCode, "Cannot select Data Source." );
@@ -1828,7 +1829,7 @@ namespace ImageGear.TWAIN
                     page = AcquirePageMemory();
                     break;
                 default:
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                         "Transfer mode is not supported.", (int)xferMech);
                     break;
             }
@@ -1863,11 +1864,11 @@ namespace ImageGear.TWAIN
                 switch (retCode)
                 {
                     case IGReturnCodes.CANCEL:
-                        ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_CANCELLING, "User canceled image transfer.", 0);
+                        ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_OPERATION_CANCELED, "User canceled image transfer.", 0);
                         break;
                     case IGReturnCodes.XFERDONE:
                         {
-                            ImGearCodec codec = (ImGearCodec)ImGearFileFormats.Filters.Get(ImGearFormats.BMP);
+                            IImGearFormat codec = (IImGearFormat)ImGearFileFormats.Filters.Get(ImGearFormats.BMP);
                             // These BMP codec parameters are global codec state. The original
                             // values are saved, and restored after LoadPage, so other loads are
                             // not affected.
@@ -1896,8 +1897,8 @@ namespace ImageGear.TWAIN
                             GlobalUnlock(hImage);
                             byte[] mem_data = data;
 
-                            ImGearStream stream = ImGearStream.CreateFromMemory(mem_data, 0, dataSize, IGStreamAccess.READ_ONLY);
-                            page = ImGearFileFormats.LoadPage(stream, 0);
+                            EndianStream stream = EndianStream.OpenBuffer(mem_data, 0, dataSize, IGStreamAccess.READ);
+                            page = ImGearFileFormats.ReadPage(stream, 0);
                             // A DIB has no reliable resolution of its own, so the value from the
                             // image info read earlier replaces whatever the loader set.
                             page.DIB.ImageResolution = GetImageResolution(imageInfo);
@@ -1957,7 +1958,7 @@ namespace ImageGear.TWAIN
             switch(retCode)
             {
                 case IGReturnCodes.CANCEL:
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_CANCELLING, "User canceled image transfer.", 1);
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_OPERATION_CANCELED, "User canceled image transfer.", 1);
                     break;
                 case IGReturnCodes.XFERDONE:
                     break;
@@ -2040,7 +2041,7 @@ namespace ImageGear.TWAIN
                 // The size is validated before any allocation, so that a zero or negative width,
                 // length or depth never reaches the ImGearRasterPage constructor.
                 if (imageInfoBW.ImageWidth <= 0 || imageInfoBW.ImageLength <= 0 || imageInfoBW.BitsPerPixel <= 0)
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                         "Image parameters are invalid.");
 
                 imageResolution = GetImageResolution(imageInfoBW);
@@ -2134,7 +2135,7 @@ namespace ImageGear.TWAIN
                     switch(retCode)
                     {
                         case IGReturnCodes.CANCEL:
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_CANCELLING, "User canceled image transfer.", 2);
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_OPERATION_CANCELED, "User canceled image transfer.", 2);
                             break;
                         case IGReturnCodes.XFERDONE:
                         case IGReturnCodes.SUCCESS:
@@ -2163,7 +2164,7 @@ namespace ImageGear.TWAIN
                                     bGroupSet = true;
                                     break;
                                 default:
-                                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                         "Compression is not supported.", (int)retCompr);
                                     break;
                             }
@@ -2173,7 +2174,7 @@ namespace ImageGear.TWAIN
                         // G3/G4 kinds. A non-zero row size means strip-wise compressed data, which
                         // this path cannot use.
                         if( memXfer.BytesPerRow != 0 || ! bGroupSet )
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                 "Compression is not supported.", (int)retCompr);
 
                         switch (retCode)
@@ -2220,7 +2221,7 @@ namespace ImageGear.TWAIN
                                     // Only nTransferSize bytes are copied, not the whole grown
                                     // buffer, so the decoder never sees unused tail bytes.
                                     Marshal.Copy(hBuf, mem_data, 0, (int)nTransferSize);
-                                    ImGearStream stream = ImGearStream.CreateFromMemory(mem_data, 0, (int)nTransferSize, IGStreamAccess.READ_ONLY);
+                                    EndianStream stream = EndianStream.OpenBuffer(mem_data, 0, (int)nTransferSize, IGStreamAccess.READ);
                                     switch (retCompr)
                                     {
                                         case (IGTwainCompressions.GROUP31DEOL):
@@ -2244,7 +2245,7 @@ namespace ImageGear.TWAIN
                         // the source ignored the setting, so it is rejected instead of being
                         // misread.
                         if (bUseCompression)
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                 "Compression is not supported.");
 
                         if (retCode == IGReturnCodes.SUCCESS ||
@@ -2517,7 +2518,7 @@ namespace ImageGear.TWAIN
                                     // reported as a user cancel after the source has been
                                     // disabled.
                                     DisableDataSource();
-                                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_CANCELLING, "User canceled scanning.");
+                                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_OPERATION_CANCELED, "User canceled scanning.");
                                     break;
                                 case IGMessages.NULL:
                                     break;
@@ -2546,7 +2547,7 @@ namespace ImageGear.TWAIN
             if (m_bDispatched)
             {
                 m_bDispatched = false;
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_CANCELLED_BY_EVENT, "Event handler canceled scanning.");
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_OPERATION_CANCELED_BY_EVENT, "Event handler canceled scanning.");
             }
         } // ProcessModalInput()
 
@@ -2593,9 +2594,9 @@ namespace ImageGear.TWAIN
         private bool GetBoolCap(ImGearCapabilities cap)
         {
             // check the cap's ImGearItemType
-            if (IGItemType.BOOL != ImGearCap.GetItemType(cap))
+            if (TwainItemType.TW_BOOL != ImGearCap.EnumDataType(cap))
             {
-                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                     "Specified CAP " + cap.ToString() + " is not of BOOL type!");
             }
 
@@ -2659,11 +2660,11 @@ namespace ImageGear.TWAIN
                 // caller asked for separate files.
                 switch (format)
                 {
-                    case (ImGearFormats.TIFF):
+                    case (ImGearFormats.TIF):
                     case (ImGearFormats.DICOM):
                     case (ImGearFormats.EMF):
                     case (ImGearFormats.GIF):
-                    case (ImGearFormats.JPEG2000):
+                    case (ImGearFormats.JP2):
                     case (ImGearFormats.PDF):
                     case (ImGearFormats.WMF):
                         bMultiPage = true;
@@ -2713,30 +2714,30 @@ namespace ImageGear.TWAIN
                 {
                     case (ImGearPixelType.BW):
                         if (bitDepth != 1)
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                 "Pixel type and bit depth mismatch.", (int)pixelType, bitDepth);
 
                         // VANILLA means 0 is white, so it gets the white-at-zero palette. Any
                         // other flavor gets the inverted one.
                         if (pixelFlavor == (ImGearPixelFlavor.VANILLA))
-                            palette = Palette.BWPalette(bitDepth);
+                            palette = PaletteHelper.CreateInvertedGrayPalette(bitDepth);
                         else
-                            palette = Palette.MBWPalette(bitDepth);
+                            palette = PaletteHelper.CreateGrayPalette(bitDepth);
                         break;
                     case (ImGearPixelType.GRAY):
                         if (bitDepth == 24)
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                 "Pixel type and bit depth mismatch.", (int)pixelType, bitDepth);
 
                         if (pixelFlavor == (ImGearPixelFlavor.VANILLA))
-                            palette = Palette.BWPalette(bitDepth);
+                            palette = PaletteHelper.CreateInvertedGrayPalette(bitDepth);
                         else
-                            palette = Palette.MBWPalette(bitDepth);
+                            palette = PaletteHelper.CreateGrayPalette(bitDepth);
                         break;
                     case (ImGearPixelType.PALETTE):
                         // get the palette if it exists and translate it to B/W or color
                         if (bitDepth == 24)
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                 "Pixel type and bit depth mismatch.", (int)pixelType, bitDepth);
 
                         TW_PALETTE8 twPalette8 = new TW_PALETTE8();
@@ -2747,19 +2748,19 @@ namespace ImageGear.TWAIN
 
                         // Only RGB palettes are accepted. Other types throw and end in the default
                         // palette from the catch block.
-                        if (twPalette8.PaletteType != IGConsts.TWPT_RGB)
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                        if (twPalette8.PaletteType != IGConsts.TWPA_RGB)
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                 "Palette type is not supported.", twPalette8.PaletteType);
 
-                        int iNumberOfColors = Palette.GetNumberOfColors(bitDepth);
+                        int iNumberOfColors = PaletteHelper.GetEntryCount(bitDepth);
                         if (iNumberOfColors == 0)
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                 "Palette type and bit depth mismatch.", (int)twPalette8.PaletteType, bitDepth);
 
                         // The source must provide exactly 2^depth entries. For example, an 8-bit
                         // image needs 256 colors.
                         if (twPalette8.NumColors != iNumberOfColors)
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                 "Palette size and bit depth mismatch.", iNumberOfColors, (int)twPalette8.NumColors);
 
                         palette = new ImGearRGBQuad[iNumberOfColors];
@@ -2775,11 +2776,11 @@ namespace ImageGear.TWAIN
                         break;
                     case (ImGearPixelType.RGB):
                         if (bitDepth != 24)
-                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                            ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                                 "Pixel type and bit depth mismatch.", (int)pixelType, bitDepth);
                         break;
                     default:
-                        ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                        ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                             "Pixel type is not supported.", (int)pixelType);
                         break;
                 }   // switch pixel type
@@ -2788,7 +2789,7 @@ namespace ImageGear.TWAIN
             catch
             {
                 // we have to use default palettes
-                palette = Palette.MBWPalette(bitDepth);
+                palette = PaletteHelper.CreateGrayPalette(bitDepth);
             }
 
             return palette;
@@ -2801,37 +2802,37 @@ namespace ImageGear.TWAIN
         /// <returns>ImGearColorSpace.</returns>
         private ImGearColorSpace ImGearPixelTypeToImGearColorSpace(ImGearPixelType pixelType)
         {
-            ImGearColorSpace colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.CsUndefined);
+            ImGearColorSpace colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.NONE);
             switch( pixelType )
             {
                 case (ImGearPixelType.BW):
-                    colorSpace.Value = ImGearColorSpaceIDs.Cs1BitGray;
+                    colorSpace.Value = ImGearColorSpaceIDs.Grayscale;
                     break;
                 case (ImGearPixelType.GRAY):
-                    colorSpace.Value = ImGearColorSpaceIDs.CsGray;
+                    colorSpace.Value = ImGearColorSpaceIDs.Grayscale;
                     break;
                 case (ImGearPixelType.RGB):
-                    colorSpace.Value = ImGearColorSpaceIDs.CsRGB;
+                    colorSpace.Value = ImGearColorSpaceIDs.RGB;
                     break;
                 case (ImGearPixelType.PALETTE):
                     // PALETTE images are given a 1-bit gray color space here, which also
                     // determines the channel count used in AcquirePageMemory.
-                    colorSpace.Value = ImGearColorSpaceIDs.Cs1BitGray;
+                    colorSpace.Value = ImGearColorSpaceIDs.Grayscale;
                     break;
                 case (ImGearPixelType.CMY):
-                    colorSpace.Value = ImGearColorSpaceIDs.CsCMY;
+                    colorSpace.Value = ImGearColorSpaceIDs.CMY;
                     break;
                 case (ImGearPixelType.CMYK):
-                    colorSpace.Value = ImGearColorSpaceIDs.CsCMYK;
+                    colorSpace.Value = ImGearColorSpaceIDs.CMYK;
                     break;
                 case (ImGearPixelType.YUV):
-                    colorSpace.Value = ImGearColorSpaceIDs.CsYUV;
+                    colorSpace.Value = ImGearColorSpaceIDs.YUV;
                     break;
                 case (ImGearPixelType.CIEXYZ):
-                    colorSpace.Value = ImGearColorSpaceIDs.CsXYZ;
+                    colorSpace.Value = ImGearColorSpaceIDs.XYZ;
                     break;
                 default:
-                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+                    ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
                         "Pixel type is not supported.", (int)pixelType);
                     break;
             }
@@ -2867,30 +2868,30 @@ namespace ImageGear.TWAIN
             switch (twainResUnits)
             {
                 case (ImGearUnits.INCHES):
-                    imageResolution.Units = ImGearResolutionUnits.Inch_ResolutionUnit;
+                    imageResolution.Units = ImGearResolutionUnits.INCHES;
                     break;
                 case (ImGearUnits.CENTIMETERS):
-                    imageResolution.Units = ImGearResolutionUnits.Centimeter_ResolutionUnit;
+                    imageResolution.Units = ImGearResolutionUnits.CENTIMETERS;
                     break;
                 case (ImGearUnits.PICAS):
                     imageResolution.XDenominator *= 6;
                     imageResolution.YDenominator *= 6;
-                    imageResolution.Units = ImGearResolutionUnits.Inch_ResolutionUnit;
+                    imageResolution.Units = ImGearResolutionUnits.INCHES;
                     break;
                 case (ImGearUnits.POINTS):
                     imageResolution.XDenominator *= 72;
                     imageResolution.YDenominator *= 72;
-                    imageResolution.Units = ImGearResolutionUnits.Inch_ResolutionUnit;
+                    imageResolution.Units = ImGearResolutionUnits.INCHES;
                     break;
                 case (ImGearUnits.TWIPS):
                     imageResolution.XDenominator *= 1440;
                     imageResolution.YDenominator *= 1440;
-                    imageResolution.Units = ImGearResolutionUnits.Inch_ResolutionUnit;
+                    imageResolution.Units = ImGearResolutionUnits.INCHES;
                     break;
                 // With pixel units there is no physical resolution, so the unit is set to none and
                 // the numbers are kept as they are.
                 case (ImGearUnits.PIXELS):
-                    imageResolution.Units = ImGearResolutionUnits.No_ResolutionUnit;
+                    imageResolution.Units = ImGearResolutionUnits.NO_ABS;
                     // Any unit not listed leaves the Units field at its default.
                     break;
             }
@@ -2977,7 +2978,7 @@ namespace ImageGear.TWAIN
 					{
 						if (GetConditionDescription != null)
 							errorMessage = errorMessage + " " + GetConditionDescription;
-						ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_GENERAL_ERROR,
+						ImGearException.ThrowError((ImageGear.Core.ImGearErrorCodes)ImGearErrorCodes.TWAIN_FAILURE,
 							errorMessage, additionalInfo1, additionalInfo2);
 					}
 					break;

@@ -153,7 +153,7 @@ namespace ImageGear.TWAIN
 			// the layout read through _pContainer would be wrong.
 			if (_cap.ConType != cap.ConType)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.INVALID_ARGUMENT, "ErrorContainers");
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "ErrorContainers");
 			}
 
 			// From here on, this object owns the given handle and frees it when it is cleaned up.
@@ -248,7 +248,7 @@ namespace ImageGear.TWAIN
 					size = 1026;
 					break;
 				default:
-					ImGearException.ThrowError(ImGearErrorCodes.INVALID_ARGUMENT, "ImGearCapUnknownDataType");
+					ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "ImGearCapUnknownDataType");
 					break;
 			}
 
@@ -320,7 +320,7 @@ namespace ImageGear.TWAIN
 					data = Marshal.PtrToStringAnsi(pData);
 					break;
 				default:
-					ImGearException.ThrowError(ImGearErrorCodes.INVALID_ARGUMENT, "ImGearCapUnknownDataType");
+					ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "ImGearCapUnknownDataType");
 					break;
 			}
 
@@ -394,7 +394,7 @@ namespace ImageGear.TWAIN
 					Marshal.WriteByte(pData, length, 0);
 					break;
 				default:
-					ImGearException.ThrowError(ImGearErrorCodes.INVALID_ARGUMENT, "ImGearCapUnknownDataType");
+					ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "ImGearCapUnknownDataType");
 					break;
 			}
 		}

@@ -185,7 +185,7 @@ namespace ImageGear.TWAIN
 			// even if its value fits.
 			if (!IsValidType(o))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.INVALID_ARGUMENT);
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
 			}
 
 			IntPtr pData = ShiftPtr(typeof(TW_RANGE), componentName);

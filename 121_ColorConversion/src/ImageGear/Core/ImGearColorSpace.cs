@@ -26,6 +26,7 @@ namespace ImageGear.Core
 			s_ColorChannelsQty[(int)ImGearColorSpaceIDs.Lab] = 3;
 			s_ColorChannelsQty[(int)ImGearColorSpaceIDs.Luv] = 3;
 			s_ColorChannelsQty[(int)ImGearColorSpaceIDs.CMYK] = 4;
+			s_ColorChannelsQty[(int)ImGearColorSpaceIDs.XYZ] = 3;
 		}
 
 		/// <summary>

@@ -154,6 +154,11 @@ namespace ImageGear.Core
 		/// </summary>
 		YUV,
 		/// <summary>
+		/// CIE XYZ color space (the TWAIN module's CIEXYZ pixel type); a new value, only its
+		/// uniqueness matters.
+		/// </summary>
+		XYZ,
+		/// <summary>
 		/// A bit mask that can be applied to ChannelGroupType to preserve the color space.
 		/// </summary>
 		ColorMask = 0x00FF,
@@ -624,7 +629,12 @@ namespace ImageGear.Core
         // Named by 060 (insurance card images): a toolkit call that finds no connection present.
         IG_ERROR_NO_CONNECTION_PRESENT,
         // Named by 094 (person photo): the error for a toolkit licence that has run out.
-        IMG_ERR_LICENSE_EXPIRED
+        IMG_ERR_LICENSE_EXPIRED,
+        // Named by the TWAIN module (189/182): a null argument, a native block that cannot be
+        // locked, an item index outside a capability container.
+        NULL_POINTER,
+        OUTOFMEMORY,
+        INDEX_OUT_OF_RANGE
 
     };
 

@@ -50,5 +50,9 @@ namespace ImageGear.Formats
         XBM = 41,
         XPM = 42,
         XWD = 43,
+        // Named by the TWAIN module (189) among the formats that hold several pages; new values,
+        // only their uniqueness matters.
+        EMF = 44,
+        WMF = 45,
     }
 }

@@ -11,5 +11,8 @@ namespace ImageGear.Formats
         INSERT,
         NEW_FILE,
         NEW_FILE_OR_OVERWRITE,
+        // Named by the TWAIN module (189) for saving each acquired page at its page number; a new
+        // value, only its uniqueness matters.
+        SaveSingleImage,
     }
 }
