@@ -39,7 +39,7 @@ namespace ImageGear.Processing.Internal
             this.mOriginalBitDepth = -1;
             // RGB here means the colour space was not changed. A page that really is RGB is never
             // converted, so Restore has nothing to undo.
-            this.mOriginalColorSpace = ImGearColorSpaceIDs.CSID_RGB;
+            this.mOriginalColorSpace = ImGearColorSpaceIDs.RGB;
 
             SupportedFormat[] lFormats = GetSupportedFormats();
             bool bWrongColorSpace = true;
@@ -80,7 +80,7 @@ namespace ImageGear.Processing.Internal
                 this.mOriginalColorSpace = lColorSpace;
                 // The colour space is converted before the depth is changed, so the new channel
                 // depths apply to the RGB layout.
-                ImGearRasterProcessing.ConvertColorSpace(page, new ImGearColorSpace(ImGearColorSpaceIDs.CSID_RGB));
+                ImGearRasterProcessing.ConvertColorSpace(page, new ImGearColorSpace(ImGearColorSpaceIDs.RGB));
             }
             if (bWrongBitDepth)
             {
@@ -101,13 +101,13 @@ namespace ImageGear.Processing.Internal
             // are compared with exact string equality.
             SupportedFormat[] lFormats = new SupportedFormat[9];
 
-            lFormats[0] = new SupportedFormat(ResourceStrings.Get(595), 24, ImGearColorSpaceIDs.CSID_RGB);
-            lFormats[1] = new SupportedFormat(ResourceStrings.Get(595), 48, ImGearColorSpaceIDs.CSID_RGB);
-            lFormats[2] = new SupportedFormat(ResourceStrings.Get(624), 24, ImGearColorSpaceIDs.CSID_RGB);
-            lFormats[3] = new SupportedFormat(ResourceStrings.Get(624), 48, ImGearColorSpaceIDs.CSID_RGB);
-            lFormats[4] = new SupportedFormat(ResourceStrings.Get(635), 24, ImGearColorSpaceIDs.CSID_RGB);
-            lFormats[5] = new SupportedFormat(ResourceStrings.Get(644), 24, ImGearColorSpaceIDs.CSID_RGB);
-            lFormats[6] = new SupportedFormat(ResourceStrings.Get(644), 48, ImGearColorSpaceIDs.CSID_RGB);
+            lFormats[0] = new SupportedFormat(ResourceStrings.Get(595), 24, ImGearColorSpaceIDs.RGB);
+            lFormats[1] = new SupportedFormat(ResourceStrings.Get(595), 48, ImGearColorSpaceIDs.RGB);
+            lFormats[2] = new SupportedFormat(ResourceStrings.Get(624), 24, ImGearColorSpaceIDs.RGB);
+            lFormats[3] = new SupportedFormat(ResourceStrings.Get(624), 48, ImGearColorSpaceIDs.RGB);
+            lFormats[4] = new SupportedFormat(ResourceStrings.Get(635), 24, ImGearColorSpaceIDs.RGB);
+            lFormats[5] = new SupportedFormat(ResourceStrings.Get(644), 24, ImGearColorSpaceIDs.RGB);
+            lFormats[6] = new SupportedFormat(ResourceStrings.Get(644), 48, ImGearColorSpaceIDs.RGB);
             lFormats[7] = new SupportedFormat(ResourceStrings.Get(644), 32, ImGearColorSpaceIDs.CSID_HIGHG22_RGB);
             lFormats[8] = new SupportedFormat(ResourceStrings.Get(644), 64, ImGearColorSpaceIDs.CSID_HIGHG22_RGB);
 
@@ -118,7 +118,7 @@ namespace ImageGear.Processing.Internal
         {
             // Undoes the colour space first, then the depth, in the same order the constructor
             // applied them.
-            if (mOriginalColorSpace != ImGearColorSpaceIDs.CSID_RGB)
+            if (mOriginalColorSpace != ImGearColorSpaceIDs.RGB)
                 ImGearRasterProcessing.ConvertColorSpace(mPage, new ImGearColorSpace(mOriginalColorSpace));
             if (mOriginalBitDepth != -1)
                 ImGearRasterProcessing.ChangeChannelDepths(mPage, mOriginalChannelDepths);

@@ -103,23 +103,23 @@ namespace App
         switch(bitsPerChannel)
         {
           case 8:
-          hsrc = (byte[])Source.m_DataArray;
-          hdst = (byte[])Destination.m_DataArray;
+          hsrc = (byte[])Source.Pixels;
+          hdst = (byte[])Destination.Pixels;
           break;
           case 16:
-            hisrc = (short[])Source.m_DataArray;
-            hidst = (short[])Destination.m_DataArray;
+            hisrc = (short[])Source.Pixels;
+            hidst = (short[])Destination.Pixels;
           break;
           case 32:
-            hlsrc = (int[])Source.m_DataArray;
-            hldst = (int[])Destination.m_DataArray;
+            hlsrc = (int[])Source.Pixels;
+            hldst = (int[])Destination.Pixels;
           break;
         }
       }
 
       private int GetDataIndex(int i, int j)
       {
-        return(Source.ScanOffset(j+Center.Y)+(i+Center.X)*ChannelCount);
+        return(Source.GetRowOffset(j+Center.Y)+(i+Center.X)*ChannelCount);
       }
 
       /// <summary>
@@ -211,7 +211,7 @@ namespace App
 
         int xs = 0;
         int ys = 0;
-        int nsrcbwidth = Destination.ScanWidth();
+        int nsrcbwidth = Destination.GetRowStride();
         int diff = LastChannel + 1 - FirstChannel;
         bool sign = Source.Signed;
 
@@ -719,7 +719,8 @@ namespace App
 
         im_dst=new ArrayDIB(w,h,Source.ColorSpace,Source.ChannelDepths,true);
 
-        ImGearDIB.Copy(im_dst,Source);
+        ImGearDIB.CopyAttributes(im_dst,Source);
+        ImGearDIB.CopyPixels(im_dst,Source);
 
         int i,j,k;
         double z=0;
@@ -736,16 +737,16 @@ namespace App
         switch(bitsPerChannel)
         {
           case 8:
-          src_b=(byte[])Source.m_DataArray;
-          dst_b=(byte[])im_dst.m_DataArray;
+          src_b=(byte[])Source.Pixels;
+          dst_b=(byte[])im_dst.Pixels;
           break;
           case 16:
-          src_s=(short[])Source.m_DataArray;
-          dst_s=(short[])im_dst.m_DataArray;
+          src_s=(short[])Source.Pixels;
+          dst_s=(short[])im_dst.Pixels;
           break;
           case 32:
-          src_i=(int[])Source.m_DataArray;
-          dst_i=(int[])im_dst.m_DataArray;
+          src_i=(int[])Source.Pixels;
+          dst_i=(int[])im_dst.Pixels;
           break;
         }
 
@@ -769,7 +770,7 @@ namespace App
 
         for(j=0;j<h;++j)
         {
-          int dstrow=im_dst.ScanOffset(j);
+          int dstrow=im_dst.GetRowOffset(j);
 
           int y=FirstCorner.Y-j;
           int ady=y*u+d1;
@@ -813,7 +814,7 @@ namespace App
               {
                 int xs=(int)((w-1)*z+0.5);
                 int ys=(int)((h-1)*w1+0.5);
-                int ofss=Source.ScanOffset(ys)+xs*ChannelCount;
+                int ofss=Source.GetRowOffset(ys)+xs*ChannelCount;
                 
                 switch(bitsPerChannel)
                 {

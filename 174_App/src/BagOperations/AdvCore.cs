@@ -1,3 +1,4 @@
+using App.Metadata;
 using System;
 using ImageGear.Processing.ImageClean;
 using App.Imaging;
@@ -62,7 +63,7 @@ namespace BagOperations
         {
             // SIZE becomes the new capacity even when it is smaller than dwCurrentSize, so a
             // caller must never shrink below the blocks in use.
-            ptr_bag.lpData = (AT_BAGBLOCK[]) ArrayResizer.newInstance(ptr_bag.lpData, (Int32) SIZE);
+            ptr_bag.lpData = (AT_BAGBLOCK[]) ArrayResizer.Resize(ptr_bag.lpData, (Int32) SIZE);
             ptr_bag.dwMaxSize = (Int32)SIZE;
             return true;
         }
@@ -79,7 +80,7 @@ namespace BagOperations
                 return true;
 
             // allocate new array area
-            ptr_array.lpData = (Object[])ArrayResizer.newInstance(ptr_array.lpData, (Int32)wSize);
+            ptr_array.lpData = (Object[])ArrayResizer.Resize(ptr_array.lpData, (Int32)wSize);
             ptr_array.dwMaxSize = (Int32)wSize;
             return true;
         }
@@ -92,7 +93,7 @@ namespace BagOperations
         {
 	        if(ptr_bag.dwCurrentSize >= ptr_bag.dwMaxSize)
             {
-		        AT_BAGBLOCK[] ptr_temp = (AT_BAGBLOCK[])ArrayResizer.newInstance(ptr_bag.lpData, (Int32)(ptr_bag.dwMaxSize + GrowStep));
+		        AT_BAGBLOCK[] ptr_temp = (AT_BAGBLOCK[])ArrayResizer.Resize(ptr_bag.lpData, (Int32)(ptr_bag.dwMaxSize + GrowStep));
 		        ptr_bag.lpData = ptr_temp;
 		        ptr_bag.dwMaxSize += GrowStep;
 	        }
@@ -204,7 +205,7 @@ namespace BagOperations
         {
 	        if(ptr_array.dwCurrentSize >= ptr_array.dwMaxSize)
             {
-                ptr_array.lpData = (Object[]) ArrayResizer.newInstance(ptr_array.lpData, (Int32)(ptr_array.dwMaxSize + GrowStep));
+                ptr_array.lpData = (Object[]) ArrayResizer.Resize(ptr_array.lpData, (Int32)(ptr_array.dwMaxSize + GrowStep));
 		        ptr_array.dwMaxSize += GrowStep;
 	        }
 	        ptr_array.lpData[ptr_array.dwCurrentSize] = ptr_atObject;

@@ -209,7 +209,7 @@ namespace BagOperations
             // Row i equal to the height is not rejected by this test.
             if (i > h)
                 return false;
-            int[] srcline = pDIB.a[i];
+            int[] srcline = pDIB.RowRuns[i];
             pset = 1;        // set next value to read as 1-st run start
             // Element 0 of the scan-line array holds its length. Start and end values are stored
             // in pairs from index 1. For example, srcline[0] = 7 gives (7-1)/2-1 = 2 runs.
@@ -322,7 +322,7 @@ namespace BagOperations
                 if (prun.dwBagSize > prun.dwMaxSize - 2)
                 {
                     prun.dwMaxSize = prun.dwMaxSize + 2048;
-                    prun.lpData = (AT_BAGBLOCK[])ArrayResizer.a(prun.lpData, prun.dwMaxSize);
+                    prun.lpData = (AT_BAGBLOCK[])ArrayResizer.Resize(prun.lpData, prun.dwMaxSize);
                 }
             }
             return true;
@@ -452,7 +452,7 @@ namespace BagOperations
                             {
                                 if (fAdded)
                                 {
-                                    if (!BagHelpers.ExpandBagAt(ref pprun, xright, x0, ii, x1))
+                                    if (!BagHelpers.ExpandBagAt(ref pprun, xright, x0, ii, x1, ii))
                                         return false;
                                     run_length = xright;
                                     fAdded = false;

@@ -227,7 +227,7 @@ namespace BagOperations
                 // Packed row buffer, one bit per pixel, rounded up to whole bytes. For example, a
                 // width of 1000 needs 125 bytes and a width of 1001 needs 126.
                 byte[] bOut = new byte[(Image.Width + 7) / 8];
-                int[] pRaster = RowBits.a(Image.Width);
+                int[] pRaster = PixelStorage.CreateEmptyRow(Image.Width);
 
                 PatternSearchState cons = (PatternSearchState)BagHelpers.GetItem(param.PrimaryArray, k);
 
@@ -236,14 +236,14 @@ namespace BagOperations
                 {
                     for (i = 0; i < cons.Area.Height; i++)
                     {
-                        int[] srcRaster = Image.a[i + cons.Area.Top];
+                        int[] srcRaster = Image.RowRuns[i + cons.Area.Top];
 
                         // When this check holds for a row, the row returned by
-                        // RowBits.a(Image.Width) is used in its place before unpacking.
-                        if (RowBits.b(srcRaster))
+                        // PixelStorage.CreateEmptyRow(Image.Width) is used in its place before unpacking.
+                        if (PixelStorage.IsUninitialized(srcRaster))
                             srcRaster = pRaster;
 
-                        RowBits.a(srcRaster, bOut, 0, -1);
+                        PixelStorage.a(srcRaster, bOut, 0, -1);
 
                         // converting all from one bit to byte
                         blackPix = (byte[])BagHelpers.GetItem(Asi, i);
@@ -290,12 +290,12 @@ namespace BagOperations
                             }
                         }
 
-                        int[] Raster = RowBits.b(Image.Width);
+                        int[] Raster = PixelStorage.CreateRowBuffer(Image.Width);
                         // Assigning again to the DIB image
-                        RowBits.a(bOut, 0, Raster, Image.Width);
+                        PixelStorage.a(bOut, 0, Raster, Image.Width);
                         // Writes the repacked row back in place. Other rows of the image are not
                         // touched.
-                        Image.a[i + cons.Area.Top] = RowBits.b(Raster);
+                        Image.RowRuns[i + cons.Area.Top] = PixelStorage.CompactRow(Raster);
                     }
                 }
             }
@@ -947,17 +947,17 @@ namespace BagOperations
                 if (baginfo.xLeft != -1 && baginfo.nState == -2)
                 {
                     byte[] bOut = new byte[(Image.Width + 7) / 8];
-                    int[] pRaster = RowBits.a(Image.Width);
+                    int[] pRaster = PixelStorage.CreateEmptyRow(Image.Width);
 
                     for (num2 = 0; num2 < heig; num2++)
                     {
                         // getting the source raster
-                        int[] srcRaster = Image.a[num2 + baginfo.yLeft];
+                        int[] srcRaster = Image.RowRuns[num2 + baginfo.yLeft];
 
-                        if (RowBits.b(srcRaster))
+                        if (PixelStorage.IsUninitialized(srcRaster))
                             srcRaster = pRaster;
 
-                        RowBits.a(srcRaster, bOut, 0, -1);
+                        PixelStorage.a(srcRaster, bOut, 0, -1);
 
                         // converting all from one bit to byte
                         pbyt = (byte[])BagHelpers.GetItem(maskArr, num2);
@@ -1020,10 +1020,10 @@ namespace BagOperations
                                 }
                             }
 
-                            int[] Raster = RowBits.b(Image.Width);
+                            int[] Raster = PixelStorage.CreateRowBuffer(Image.Width);
                             // Assigning again to the DIB image
-                            RowBits.a(bOut, 0, Raster, Image.Width);
-                            Image.a[num2 + baginfo.yLeft] = RowBits.b(Raster);
+                            PixelStorage.a(bOut, 0, Raster, Image.Width);
+                            Image.RowRuns[num2 + baginfo.yLeft] = PixelStorage.CompactRow(Raster);
                         }
                     }
                 }
@@ -1043,15 +1043,15 @@ namespace BagOperations
 
             byte[] bOut = new byte[(Image.Width + 7) / 8];
 
-            RowBits.a(Image.Width);
+            PixelStorage.CreateEmptyRow(Image.Width);
 
             for (locali = 0; locali < Height; locali++)
             {
-                int[] pRaster = Image.a[locali + mRect.Top];
+                int[] pRaster = Image.RowRuns[locali + mRect.Top];
 
                 // When this check holds, the row is treated as all 0 before the rectangle is
                 // painted.
-                if (RowBits.b(pRaster))
+                if (PixelStorage.IsUninitialized(pRaster))
                 {
                     for (int j = 0; j < allLine.Length; j++)
                     {
@@ -1061,7 +1061,7 @@ namespace BagOperations
                 else
                 {
                     // getting the source raster
-                    RowBits.a(pRaster, bOut, 0, -1);
+                    PixelStorage.a(pRaster, bOut, 0, -1);
 
                     // converting all from one bit to byte
                     for (int j = 0; j < allLine.Length; j++)
@@ -1103,10 +1103,10 @@ namespace BagOperations
                     }
                 }
 
-                int[] Raster = RowBits.b(Image.Width);
+                int[] Raster = PixelStorage.CreateRowBuffer(Image.Width);
                 // Assigning again to the DIB image
-                RowBits.a(bOut, 0, Raster, Image.Width);
-                Image.a[locali + mRect.Top] = RowBits.b(Raster);
+                PixelStorage.a(bOut, 0, Raster, Image.Width);
+                Image.RowRuns[locali + mRect.Top] = PixelStorage.CompactRow(Raster);
             }
         }
 
@@ -1152,17 +1152,17 @@ namespace BagOperations
                 if (baginfo.xLeft != -1)
                 {
                     byte[] bOut = new byte[(Image.Width + 7) / 8];
-                    int[] pRaster = RowBits.a(Image.Width);
+                    int[] pRaster = PixelStorage.CreateEmptyRow(Image.Width);
 
                     for (locali = 0; locali < adwBagSize; locali++)
                     {
                         // getting the source raster
-                        int[] srcRaster = Image.a[locali + baginfo.yLeft];
+                        int[] srcRaster = Image.RowRuns[locali + baginfo.yLeft];
 
-                        if (RowBits.b(srcRaster))
+                        if (PixelStorage.IsUninitialized(srcRaster))
                             srcRaster = pRaster;
 
-                        RowBits.a(srcRaster, bOut, 0, -1);
+                        PixelStorage.a(srcRaster, bOut, 0, -1);
 
                         // converting all from one bit to byte
                         pbyt = (byte[])BagHelpers.GetItem(HolesBitOffsets, locali);
@@ -1224,10 +1224,10 @@ namespace BagOperations
                                 }
                             }
 
-                            int[] Raster = RowBits.b(Image.Width);
+                            int[] Raster = PixelStorage.CreateRowBuffer(Image.Width);
                             // Assigning again to the DIB image
-                            RowBits.a(bOut, 0, Raster, Image.Width);
-                            Image.a[locali + baginfo.yLeft] = RowBits.b(Raster);
+                            PixelStorage.a(bOut, 0, Raster, Image.Width);
+                            Image.RowRuns[locali + baginfo.yLeft] = PixelStorage.CompactRow(Raster);
                         }
                     }
                 }
@@ -1270,7 +1270,7 @@ namespace BagOperations
 
                 for (row = 0; row < height; row++)
                 {
-                    int[] runs = Image.a[row];
+                    int[] runs = Image.RowRuns[row];
                     // Each row's run array starts with its length, followed by pairs of start and
                     // end values. A count above 0 means the row contains at least one run. The
                     // topmost such row, minus 2 and clamped at 0, becomes the top.
@@ -1284,7 +1284,7 @@ namespace BagOperations
 
                 for (row = height - 1; row >= 0; row--)
                 {
-                    int[] runs = Image.a[row];
+                    int[] runs = Image.RowRuns[row];
                     // Searches from the bottom. The bottom bound is the last row with a run plus
                     // 2, clamped to the last row.
                     int count = (runs[0] - 1) / 2 - 1;
@@ -1302,7 +1302,7 @@ namespace BagOperations
                 // at Left = width and Right = -1, so the first row with ink sets both.
                 for (row = bounds.Top; row <= bounds.Bottom; row++)
                 {
-                    int[] runs = Image.a[row];
+                    int[] runs = Image.RowRuns[row];
                     int count = (runs[0] - 1) / 2 - 1;
                     if (count > 0)
                     {
@@ -1330,8 +1330,8 @@ namespace BagOperations
                 else
                     bounds.Right = width - 1;
 
-                Image = (RunLengthDib)ImageCropper.a(Image, bounds.Left, bounds.Top, bounds.Width, bounds.Height);
-                page.a(Image);
+                Image = (RunLengthDib)ColorConversion.DibCropper.Crop(Image, bounds.Left, bounds.Top, bounds.Width, bounds.Height);
+                page.InternalDIB = Image;
             }
         }
 
@@ -1361,10 +1361,10 @@ namespace BagOperations
                 if (ByteBool == true)
                 {
                     ImGearRectangle invert = new ImGearRectangle(0, 0, dWidth, dHeight);
-                    myDIBImage = (RunLengthDib)ImageRegion.a(myDIBImage, ImGearContrastModes.PALETTE, invert);
+                    myDIBImage = (RunLengthDib)ColorConversion.PaletteContrastHelper.ApplyContrastMode(myDIBImage, ImGearContrastModes.PALETTE, invert);
                     // The inverted bitmap is set back on the page, since the contrast call returns
                     // its own bitmap.
-                    im.a(myDIBImage);
+                    im.InternalDIB = myDIBImage;
                 }
 
             }
@@ -1393,7 +1393,7 @@ namespace BagOperations
             int i;
             int Sum = 0;
 
-            int[] lineptr = cv.a[lin];
+            int[] lineptr = cv.RowRuns[lin];
             // Number of start and end pairs after the length entry. For example, a length of 5
             // gives 2 pairs.
             Rumbs = (lineptr[0] - 1) / 2;
@@ -1428,36 +1428,36 @@ namespace BagOperations
                     // The side values 0, 1, 3 and 2 tell TraceBorders which page edge the current
                     // pass works on.
                     RemoveBorderRuns(myDIBImage, 0, option, 0, dHeight - 1, 1);
-                    ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
+                    ColorConversion.DibFlipper.Flip(myDIBImage, default(ImGearFlipModes));
                     RemoveBorderRuns(myDIBImage, 1, option, 0, dHeight - 1, 1);
-                    ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
-                    myDIBImage = (RunLengthDib)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_90);
+                    ColorConversion.DibFlipper.Flip(myDIBImage, default(ImGearFlipModes));
+                    myDIBImage = (RunLengthDib)ColorConversion.RotationHelper.Rotate(myDIBImage, ImGearRotationValues.VALUE_90);
                     RemoveBorderRuns(myDIBImage, 3, option, 0, dWidth - 1, 1);
-                    ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
+                    ColorConversion.DibFlipper.Flip(myDIBImage, default(ImGearFlipModes));
                     RemoveBorderRuns(myDIBImage, 2, option, 0, dWidth - 1, 1);
-                    ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
-                    myDIBImage = (RunLengthDib)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_270);
+                    ColorConversion.DibFlipper.Flip(myDIBImage, default(ImGearFlipModes));
+                    myDIBImage = (RunLengthDib)ColorConversion.RotationHelper.Rotate(myDIBImage, ImGearRotationValues.VALUE_270);
                 }
                 else
                 {
                     // Without options, the rows are scanned from both ends on each orientation,
                     // using the default detection in ScanBorderLines.
                     ScanBorderLines(myDIBImage, dHeight - 1, 0, -1);
-                    ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
+                    ColorConversion.DibFlipper.Flip(myDIBImage, default(ImGearFlipModes));
                     ScanBorderLines(myDIBImage, 0, dHeight - 1, 1);
                     ScanBorderLines(myDIBImage, dHeight - 1, 0, -1);
-                    ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
-                    myDIBImage = (RunLengthDib)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_90);
+                    ColorConversion.DibFlipper.Flip(myDIBImage, default(ImGearFlipModes));
+                    myDIBImage = (RunLengthDib)ColorConversion.RotationHelper.Rotate(myDIBImage, ImGearRotationValues.VALUE_90);
                     ScanBorderLines(myDIBImage, 0, dWidth - 1, 1);
                     ScanBorderLines(myDIBImage, dWidth - 2, 0, -1);
-                    ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
+                    ColorConversion.DibFlipper.Flip(myDIBImage, default(ImGearFlipModes));
                     ScanBorderLines(myDIBImage, 0, dWidth - 1, 1);
                     ScanBorderLines(myDIBImage, dWidth - 2, 0, -1);
-                    ImageFlipper.a(myDIBImage, default(ImGearFlipModes));
-                    myDIBImage = (RunLengthDib)ImageRotator.a(myDIBImage, ImGearRotationValues.VALUE_270);
+                    ColorConversion.DibFlipper.Flip(myDIBImage, default(ImGearFlipModes));
+                    myDIBImage = (RunLengthDib)ColorConversion.RotationHelper.Rotate(myDIBImage, ImGearRotationValues.VALUE_270);
                 }
                 // The rotations return new bitmaps, so the final one must be set back on the page.
-                im.a(myDIBImage);
+                im.InternalDIB = myDIBImage;
             }
         }
 
@@ -1548,8 +1548,8 @@ namespace BagOperations
 
                     if (BlobTracer.UpdateBounds(ref bag))
                     {
-                        int[] pRaster = RowBits.a(img.Width);
-                        int[] Raster = RowBits.b(img.Width);
+                        int[] pRaster = PixelStorage.CreateEmptyRow(img.Width);
+                        int[] Raster = PixelStorage.CreateRowBuffer(img.Width);
                         byte[] bOut = new byte[(img.Width + 7) / 8];
 
                         // Remove Lines.
@@ -1559,12 +1559,12 @@ namespace BagOperations
                             int right = bag.lpData[i].xRight;
                             int top = bag.lpData[i].yLeft;
 
-                            int[] srcRaster = img.a[top];
+                            int[] srcRaster = img.RowRuns[top];
 
-                            if (RowBits.b(srcRaster))
+                            if (PixelStorage.IsUninitialized(srcRaster))
                                 srcRaster = pRaster;
 
-                            RowBits.a(srcRaster, bOut, 0, -1);
+                            PixelStorage.a(srcRaster, bOut, 0, -1);
 
                             for (j = 0; j < (right - left + 1); j++)
                             {
@@ -1574,11 +1574,11 @@ namespace BagOperations
                             }
 
                             // Assigning again to the DIB image
-                            RowBits.a(bOut, 0, Raster, img.Width);
+                            PixelStorage.a(bOut, 0, Raster, img.Width);
                             // Called with zero on the row buffer after each row is written back
                             // and before the next row is unpacked into it.
-                            ArrayResizer.a(bOut, (byte)0);
-                            img.a[top] = RowBits.b(Raster);
+                            ArrayResizer.a(bOut, 0, bOut.Length, (byte)0);
+                            img.RowRuns[top] = PixelStorage.CompactRow(Raster);
                         }
                     }
                 }
@@ -1630,8 +1630,8 @@ namespace BagOperations
                         }
                     }
 
-                    int[] pRaster = RowBits.a(img.Width);
-                    int[] Raster = RowBits.b(img.Width);
+                    int[] pRaster = PixelStorage.CreateEmptyRow(img.Width);
+                    int[] Raster = PixelStorage.CreateRowBuffer(img.Width);
                     byte[] bOut = new byte[(img.Width + 7) / 8];
 
                     // Remove Lines.
@@ -1644,12 +1644,12 @@ namespace BagOperations
                             int top = bag.lpData[lenVal].yLeft;
 
                             // getting the source raster
-                            int[] srcRaster = img.a[top];
+                            int[] srcRaster = img.RowRuns[top];
 
-                            if (RowBits.b(srcRaster))
+                            if (PixelStorage.IsUninitialized(srcRaster))
                                 srcRaster = pRaster;
 
-                            RowBits.a(srcRaster, bOut, 0, -1);
+                            PixelStorage.a(srcRaster, bOut, 0, -1);
                             for (j2 = 0; j2 < (right - left + 1); j2++)
                             {
                                 int m = (left + j2) / 8;
@@ -1658,9 +1658,9 @@ namespace BagOperations
                             }
 
                             // Assigning again to the DIB image
-                            RowBits.a(bOut, 0, Raster, img.Width);
-                            ArrayResizer.a(bOut, (byte)0);
-                            img.a[top] = RowBits.b(Raster);
+                            PixelStorage.a(bOut, 0, Raster, img.Width);
+                            ArrayResizer.a(bOut, 0, bOut.Length, (byte)0);
+                            img.RowRuns[top] = PixelStorage.CompactRow(Raster);
                         }
                     }
                 }
@@ -1800,21 +1800,21 @@ namespace BagOperations
                     CollectRowSpans(ref tempSelu, trBorder, dBagblk.yLeft, ref xVal);
 
                     int j;
-                    int[] ltValue = RowBits.a(Image.Width);
-                    int[] lpVal = RowBits.b(Image.Width);
+                    int[] ltValue = PixelStorage.CreateEmptyRow(Image.Width);
+                    int[] lpVal = PixelStorage.CreateRowBuffer(Image.Width);
                     byte[] binaryImg = new byte[(Image.Width + 7) / 8];
                     for (j = 0; j < xVal; j++)
                     {
-                        int[] srcRaster = Image.a[j + dBagblk.yLeft];
+                        int[] srcRaster = Image.RowRuns[j + dBagblk.yLeft];
 
-                        if (RowBits.b(srcRaster))
+                        if (PixelStorage.IsUninitialized(srcRaster))
                             srcRaster = ltValue;
 
-                        RowBits.a(srcRaster, binaryImg, 0, -1);
-                        ArrayResizer.a(binaryImg, (byte)0xFF);
-                        RowBits.a(binaryImg, 0, lpVal, Image.Width);
-                        ArrayResizer.a(binaryImg, (byte)0);
-                        Image.a[j + dBagblk.yLeft] = RowBits.b(lpVal);
+                        PixelStorage.a(srcRaster, binaryImg, 0, -1);
+                        ArrayResizer.a(binaryImg, 0, binaryImg.Length, (byte)0xFF);
+                        PixelStorage.a(binaryImg, 0, lpVal, Image.Width);
+                        ArrayResizer.a(binaryImg, 0, binaryImg.Length, (byte)0);
+                        Image.RowRuns[j + dBagblk.yLeft] = PixelStorage.CompactRow(lpVal);
                     }
                 }
             }
@@ -2015,17 +2015,17 @@ namespace BagOperations
                 {
                     int cur = 0;
                     byte[] bOut = new byte[(IGDib.Width + 7) / 8];
-                    int[] pRaster = RowBits.a(IGDib.Width);
+                    int[] pRaster = PixelStorage.CreateEmptyRow(IGDib.Width);
                     // The range stops before yRight, so a region's bottom row is not counted.
                     for (y = bag1.lpData[x].yLeft; y < bag1.lpData[x].yRight; y++)
                     {
                         // getting the source raster
-                        int[] srcRaster = IGDib.a[y];
+                        int[] srcRaster = IGDib.RowRuns[y];
 
-                        if (RowBits.b(srcRaster))
+                        if (PixelStorage.IsUninitialized(srcRaster))
                             srcRaster = pRaster;
 
-                        RowBits.a(srcRaster, bOut, 0, -1);
+                        PixelStorage.a(srcRaster, bOut, 0, -1);
                         for (i = bag1.lpData[x].xLeft; i < bag1.lpData[x].xRight + 1; i++)
                         {
                             byte b1 = bOut[i / 8];
@@ -2052,7 +2052,7 @@ namespace BagOperations
             dRect.Left = dRect.Top = 0;
             dRect.Right = width - 1;
             dRect.Bottom = height - 1;
-            IGDib = (RunLengthDib)ImageRegion.a(IGDib, dRect);
+            IGDib = (RunLengthDib)ColorConversion.PaletteContrastHelper.ClipBilevelRegion(IGDib, dRect);
 
             BagHelpers.InitBag(ref bag);
             if (!BlobTracer.ScanRegion(IGDib, ref bag, false, 0, 1))
@@ -2103,7 +2103,7 @@ namespace BagOperations
                     }
                 }
             }
-            IGDib = (RunLengthDib)ImageRegion.a(IGDib, dRect);
+            IGDib = (RunLengthDib)ColorConversion.PaletteContrastHelper.ClipBilevelRegion(IGDib, dRect);
 
             if (cdwsize > 0)
             {
@@ -2159,19 +2159,19 @@ namespace BagOperations
 
                 dwsize = bag.dwCurrentSize;
                 RunLengthDib myImage;
-                myImage = (RunLengthDib)ImGearDIB.a(IGDib.Width, IGDib.Height, IGDib.ColorSpace, IGDib.ChannelDepths, true);
+                myImage = (RunLengthDib)ImGearDIB.Create(IGDib.Width, IGDib.Height, IGDib.ColorSpace, IGDib.ChannelDepths, true);
 
                 for (j = 0; j < myImage.Height; j++)
                 {
                     int[] allLine;
-                    allLine = RowBits.a(myImage.Width);
-                    myImage.a[j] = RowBits.b(allLine);
+                    allLine = PixelStorage.CreateEmptyRow(myImage.Width);
+                    myImage.RowRuns[j] = PixelStorage.CompactRow(allLine);
                 }
 
                 ImGearRectangle dRect1;
                 dRect1 = new ImGearRectangle(0, 0, myImage.Width, myImage.Height);
 
-                myImage = (RunLengthDib)ImageRegion.a(myImage, dRect1);
+                myImage = (RunLengthDib)ColorConversion.PaletteContrastHelper.ClipBilevelRegion(myImage, dRect1);
 
                 for (x = 0; x < dwsize; x++)
                 {
@@ -2196,7 +2196,7 @@ namespace BagOperations
 
                 im.ROI = roiMask;
 
-                im.a(IGDib);
+                im.InternalDIB = IGDib;
                 ImGearRasterProcessing.InvertContrast(im);
                 im.ROI = prevROI;
             }
@@ -2220,10 +2220,10 @@ namespace BagOperations
                         doInvertFlag = true;
                 }
 
-                ImageStatistics.a(image, doInvertFlag,
-                    MaxDocDimension, ref maxGrayWidthOrHeight);
+                ColorConversion.SkewDetector.CountLongBlocks(image, doInvertFlag,
+                    MaxDocDimension, out maxGrayWidthOrHeight);
             }
-            // Returns 0 for non-binary images; otherwise returns the value set by ImageStatistics.
+            // Returns 0 for non-binary images; otherwise returns the count set by CountLongBlocks.
             return maxGrayWidthOrHeight;
         }
 
@@ -2241,7 +2241,7 @@ namespace BagOperations
 
             if (DIBImage is RunLengthDib)
             {
-                ImageStatistics.a((ImGearRasterPage)im, 0.0, ImGearRotationModes.EXPAND, false);
+                ColorConversion.SkewDetector.DeskewPage((ImGearRasterPage)im, 0.0, ImGearRotationModes.EXPAND, false);
                 // The bitmap is read again after the statistics call, because that call works on
                 // the page.
                 RunLengthDib Image = (RunLengthDib)im.DIB;
@@ -2268,9 +2268,9 @@ namespace BagOperations
                         break;
                 }
                 if (!bStandardDoc)
-                    Image = (RunLengthDib)ImageRotator.a(Image, ImGearRotationValues.VALUE_180);
+                    Image = (RunLengthDib)ColorConversion.RotationHelper.Rotate(Image, ImGearRotationValues.VALUE_180);
 
-                im.a(Image);
+                im.InternalDIB = Image;
             }
         }
 
@@ -2414,7 +2414,7 @@ namespace BagOperations
                     bx = Image.Height;
 
                     histogram = new int[bx];
-                    ArrayResizer.d(histogram, 0);
+                    ArrayResizer.a(histogram, 0, histogram.Length, 0);
                 }
 
                 for (i = 0; i < Basee.dwCurrentSize; i++)

@@ -25,7 +25,7 @@ namespace FourierTransform
 			if (cutoffLow >= cutoffHigh)
 			{
 				string tmp = "Parameter lower cutoff (" + cutoffLow.ToString("#0.##") + ")" + " is not smaller than upper cutoff (" + cutoffHigh.ToString("#0.##") + ")!";
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_ARGUMENT, tmp);
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, tmp);
 			}
 		}
 

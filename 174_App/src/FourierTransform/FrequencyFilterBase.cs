@@ -51,7 +51,7 @@ namespace FourierTransform
 			else
 			{
 				tmp = "Parameter lower cutoff frequency (" + cutoffFreqLow.ToString("#0.##") +") is outside of the valid range [0, 1]!";
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_ARGUMENT, tmp);
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, tmp);
 			}
 
 			// Check value of upper cutoff frequency
@@ -62,7 +62,7 @@ namespace FourierTransform
 			else
 			{
 				tmp = "Parameter higher cutoff frequency (" + cutoffFreqHigh.ToString("#0.##") +") is outside of the valid range [0, 1]!";
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_ARGUMENT, tmp);
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, tmp);
 			}
 
 			// filter order
@@ -72,7 +72,7 @@ namespace FourierTransform
 			}
 			else
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_ARGUMENT, "Parameter filter order needs to be at least 1!");
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Parameter filter order needs to be at least 1!");
 			}
 
 			// ripple factor
@@ -83,7 +83,7 @@ namespace FourierTransform
 			else
 			{
 				tmp = "Parameter ripple factor (" + rippleFactor.ToString("#0.##") +") is outside of the valid range [0, 1]!";
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_ARGUMENT, tmp);
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, tmp);
 			}
 		}
 

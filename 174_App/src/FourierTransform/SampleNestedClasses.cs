@@ -11,7 +11,7 @@ namespace FourierTransform
 		/// </summary>
 		internal static ImageGear.FreqIP.ImGearComplexObject Dct2D(ImageGear.FreqIP.ImGearComplexObject source, ImageGear.FreqIP.ImGearTransformDirections direction)
 		{
-			if(!source.IsValid()) ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.InvalidInOutObjectParam);
+			if(!source.IsValid()) ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
 
 			ImageGear.FreqIP.ImGearComplexObject o;
 			double[] re, im, r, i;
@@ -163,7 +163,7 @@ namespace FourierTransform
 		/// </summary>
 		internal static ImageGear.FreqIP.ImGearComplexObject Dst2D(ImageGear.FreqIP.ImGearComplexObject source, ImageGear.FreqIP.ImGearTransformDirections direction)
 		{
-			if(!source.IsValid()) ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.InvalidInOutObjectParam);
+			if(!source.IsValid()) ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
 
 			ImageGear.FreqIP.ImGearComplexObject o;
 			double[] re, im, r, i;
@@ -675,15 +675,15 @@ namespace FourierTransform
 
 			// The image is accepted either as one-channel HSx data at 8, 16 or 32 bits, or when
 			// the low byte of the colour space ID is ColorSpaceUser1. Anything else throws.
-			if ( (cs.Value == ImageGear.Core.ImGearColorSpaceIDs.ColorSpaceHSx) && (channels == 1) &&
+			if ( (cs.Value == ImageGear.Core.ImGearColorSpaceIDs.IHS) && (channels == 1) &&
 				((depth == 8)||(depth==16)||(depth==32)) )
 			{}
 			else
 			{
 				// Only the low byte is compared, so higher flag bits in the ID do not affect the
 				// match.
-				if(((int)cs.Value & 0xFF) != (int)ImageGear.Core.ImGearColorSpaceIDs.ColorSpaceUser1)
-					ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.UnsupportedColorSpace);
+				if(((int)cs.Value & 0xFF) != (int)ImageGear.Core.ImGearColorSpaceIDs.Unknown)
+					ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 

@@ -14,7 +14,7 @@ internal sealed class ThresholdInverseFilter : FrequencyFilterBase2
       {
       if(dThreshold < 0.0)
          {
-         ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.INVALID_ARGUMENT, "Parameter threshold needs to be non-negative!");
+         ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Parameter threshold needs to be non-negative!");
          }
       this.threshold = dThreshold;
       }

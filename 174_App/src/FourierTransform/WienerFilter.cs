@@ -14,7 +14,7 @@ internal sealed class WienerFilter : FrequencyFilterBase2
       // infinity.
       if(dWienerConstant < 0.0)
          {
-         ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.INVALID_ARGUMENT, "Parameter Wiener constant needs to be non-negative!");
+         ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Parameter Wiener constant needs to be non-negative!");
          }
       this.wienerConstant = dWienerConstant;
       }

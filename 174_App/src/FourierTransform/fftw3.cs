@@ -155,13 +155,13 @@ namespace FourierTransform
             if (_isFFTWInitialized)
                 return true;
             // checking license
-            ImGearLicense.a(ImGearLicenseFeature.FFTW3StaticImports, 10);
+            ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.FREQIP_FFTW, 10);
 
             // Without a license this throws, so the flag is never set.
-            bool isFFTWLicensed = ImGearLicense.g();
+            bool isFFTWLicensed = ImGearLicense.IsLicensed();
             if (!isFFTWLicensed)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.InsufficientLicenseGranted, "FFTW is not licensed.");
+                ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, "FFTW is not licensed.");
             }
 
             // Initializing FFTW3 library
@@ -181,10 +181,10 @@ namespace FourierTransform
 			bool shift)
 		{
 			if( ! IsFFTWInitialized )
-				ImGearException.ThrowError(ImGearErrorCodes.InitLibraryChain);
+				ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 
 			if( !source.IsValid() )
-				ImGearException.ThrowError(ImGearErrorCodes.InvalidData);
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
 			
 			int i;
 
@@ -231,7 +231,7 @@ namespace FourierTransform
 			ImGearFFTScalingMethods scalingMethod, bool shift, int width, int height)
 		{
             if (!IsFFTWInitialized)
-				ImGearException.ThrowError(ImGearErrorCodes.InitLibraryChain);
+				ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 
             int i;
             int total = width * height;

@@ -159,6 +159,10 @@ namespace ImageGear.Core
 		/// </summary>
 		XYZ,
 		/// <summary>
+		/// High-gamma (2.2) RGB, which 131's effect table names. No source gives its value: a new one.
+		/// </summary>
+		CSID_HIGHG22_RGB,
+		/// <summary>
 		/// A bit mask that can be applied to ChannelGroupType to preserve the color space.
 		/// </summary>
 		ColorMask = 0x00FF,

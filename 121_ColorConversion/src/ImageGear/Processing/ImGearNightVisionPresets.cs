@@ -11,5 +11,12 @@ public enum ImGearNightVisionPresets
 	SpyPhoto,
 	Television,
 	Martian,
-	Moonlight
+	Moonlight,
+	// Names the effects code (174) switches on; no source maps them to the members above, so they take new values (only uniqueness matters).
+	NVP_BODY_LINE,
+	NVP_GREENS,
+	NVP_FLAME_LINE,
+	NVP_LO_NODE,
+	NVP_VIDEO_NODE,
+	NVP_WHITE_LINE
 }

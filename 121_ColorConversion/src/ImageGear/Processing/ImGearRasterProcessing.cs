@@ -48,6 +48,59 @@ namespace ImageGear.Processing
 		}
 
 		/// <summary>
+		/// The conversion with raw channel handling when raw is set (no quick converters).
+		/// </summary>
+		public static void ConvertColorSpace(ImGearRasterPage page, ImGearColorSpace colorSpace, bool raw)
+		{
+			Require(Verifier.CanApplyConvertColorSpace(page, colorSpace));
+			ColorConversionFactory.Options options = new ColorConversionFactory.Options();
+			options.Raw = raw;
+			using (ColorTransform transform = ColorConversionFactory.CreatePageTransformWithOptions(page, colorSpace, options))
+			{
+				transform.Transform(page);
+			}
+		}
+
+		/// <summary>
+		/// Converts the page to the colour space, then maps each pixel's colour channels through
+		/// matrix (rows are output channels, columns input channels), clamped to the channel range.
+		/// </summary>
+		public static void ConvertColorSpace(ImGearRasterPage page, ImGearColorSpace colorSpace, double[,] matrix)
+		{
+			if (page != null && page.DIB != null && page.DIB.ColorSpace.Value != colorSpace.Value)
+			{
+				ConvertColorSpace(page, colorSpace);
+			}
+			Require(Verifier.IsPageValid(page) && matrix != null);
+			ImGearDIB dib = page.DIB;
+			int colors = Math.Min(dib.ColorSpace.ColorChannelCount, Math.Min(matrix.GetLength(0), matrix.GetLength(1)));
+			double[] input = new double[colors];
+			for (int row = 0; row < dib.Height; row++)
+			{
+				ImGearPixelArray pixels = dib.GetRowCopy(0, row, dib.Width);
+				for (int x = 0; x < dib.Width; x++)
+				{
+					for (int c = 0; c < colors; c++)
+					{
+						int max = (1 << dib.ChannelDepths[c]) - 1;
+						input[c] = pixels[x, c] & max;
+					}
+					for (int r = 0; r < colors; r++)
+					{
+						double value = 0;
+						for (int c = 0; c < colors; c++)
+						{
+							value += matrix[r, c] * input[c];
+						}
+						int max = (1 << dib.ChannelDepths[r]) - 1;
+						pixels[x, r] = (int)Math.Max(0, Math.Min(max, Math.Round(value)));
+					}
+				}
+				dib.UpdateRowFrom(0, row, pixels);
+			}
+		}
+
+		/// <summary>
 		/// Rescales every channel to the given depths; the colour space stays.
 		/// </summary>
 		public static void ChangeChannelDepths(ImGearRasterPage page, int[] channelDepths)
@@ -98,6 +151,15 @@ namespace ImageGear.Processing
 			{
 				page.InternalDIB = ContrastProcessor.ApplyGamma(page.DIB, mode, gamma, channels.Start, channels.Count, null, false);
 			}
+		}
+
+		/// <summary>
+		/// The contrast, brightness and gamma of the colour channels, in the automatic mode.
+		/// </summary>
+		public static void AdjustContrast(ImGearRasterPage page, double contrast, double brightness, double gamma)
+		{
+			AdjustContrast(page, contrast, brightness, gamma, ImGearContrastModes.AUTO,
+				new ImGearChannelRange(0, page == null ? 0 : page.DIB.ColorSpace.ColorChannelCount));
 		}
 
 		/// <summary>

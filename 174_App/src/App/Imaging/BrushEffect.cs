@@ -51,7 +51,7 @@ internal class BrushEffect : ColorConversion.SourceRegion
       if(dib is RunLengthDib)
          { elementType = typeof(byte); }
       else
-         { elementType = ((ArrayDIB)dib).a.GetType().GetElementType(); }
+         { elementType = ((ArrayDIB)dib).Pixels.GetType().GetElementType(); }
 
       // Holds brushSize rows plus verticalDiffusion rows above and below, padded by
       // horizontalDiffusion pixels per side.

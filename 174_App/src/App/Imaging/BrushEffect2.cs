@@ -65,7 +65,7 @@ namespace App.Imaging
             // Only the Brush type uses the smoothness as the kernel's soft edge. Other types build
             // the kernel with a soft edge the full radius wide and keep a coverage map the size of
             // the image for the Auto rule in Render.
-            if (pointType == ImGearBrushType.Brush)
+            if (pointType == ImGearBrushType.Points)
             {
                 BuildKernel(this.kernel, this.diameter, smoothness);
             }
@@ -175,7 +175,7 @@ namespace App.Imaging
         {
             int width = ((ImGearDIB) this.source).Width;
             int height = ((ImGearDIB) this.source).Height;
-            int stride = this.source.ct();
+            int stride = this.source.GetRowStride();
             int channels = ((ImGearDIB) this.source).ChannelCount;
             int bitsPerChannel = ((ImGearDIB) this.source).BitsPerChannel;
             bool signed = ((ImGearDIB) this.source).Signed;
@@ -186,7 +186,7 @@ namespace App.Imaging
                 return this.source;
             }
             ArrayDIB destDIB = new ArrayDIB(width, height, ((ImGearDIB) this.source).ColorSpace, ((ImGearDIB) this.source).ChannelDepths, true);
-            ImGearDIB.a((ImGearDIB) destDIB, (ImGearDIB) this.source);
+            ImGearDIB.CopyAttributes((ImGearDIB) destDIB, (ImGearDIB) this.source);
             sbyte[] sourceS8 = null;
             byte[] sourceU8 = null;
             sbyte[] destS8 = null;
@@ -204,34 +204,34 @@ namespace App.Imaging
                 case 8:
                     if (signed)
                     {
-                        sourceS8 = (sbyte[]) this.source.a;
-                        destS8 = (sbyte[]) destDIB.a;
+                        sourceS8 = (sbyte[]) this.source.Pixels;
+                        destS8 = (sbyte[]) destDIB.Pixels;
                         break;
                     }
-                    sourceU8 = (byte[]) this.source.a;
-                    destU8 = (byte[]) destDIB.a;
+                    sourceU8 = (byte[]) this.source.Pixels;
+                    destU8 = (byte[]) destDIB.Pixels;
                     break;
 
                 case 0x10:
                     if (signed)
                     {
-                        sourceS16 = (short[]) this.source.a;
-                        destS16 = (short[]) destDIB.a;
+                        sourceS16 = (short[]) this.source.Pixels;
+                        destS16 = (short[]) destDIB.Pixels;
                         break;
                     }
-                    sourceU16 = (ushort[]) this.source.a;
-                    destU16 = (ushort[]) destDIB.a;
+                    sourceU16 = (ushort[]) this.source.Pixels;
+                    destU16 = (ushort[]) destDIB.Pixels;
                     break;
 
                 case 0x20:
                     if (signed)
                     {
-                        sourceS32 = (int[]) this.source.a;
-                        destS32 = (int[]) destDIB.a;
+                        sourceS32 = (int[]) this.source.Pixels;
+                        destS32 = (int[]) destDIB.Pixels;
                         break;
                     }
-                    sourceU32 = (uint[]) this.source.a;
-                    destU32 = (uint[]) destDIB.a;
+                    sourceU32 = (uint[]) this.source.Pixels;
+                    destU32 = (uint[]) destDIB.Pixels;
                     break;
             }
             int position = 0;
@@ -241,7 +241,7 @@ namespace App.Imaging
                 position = 0;
                 // One row of fill colour is built once and copied into every row of the
                 // destination.
-                row = Array.CreateInstance(destDIB.a.GetType().GetElementType(), width * channels);
+                row = Array.CreateInstance(destDIB.Pixels.GetType().GetElementType(), width * channels);
                 for (int x = 0; x < width; x++)
                 {
                     switch (bitsPerChannel)
@@ -312,12 +312,12 @@ namespace App.Imaging
                 {
                     // Assumes each destination row starts at y*stride with the pixel data packed
                     // from the start of the row.
-                    Array.Copy(row, 0, destDIB.a, y * stride, width * channels);
+                    Array.Copy(row, 0, destDIB.Pixels, y * stride, width * channels);
                 }
             }
             else
             {
-                Array.Copy(this.source.a, 0, destDIB.a, 0, height * stride);
+                Array.Copy(this.source.Pixels, 0, destDIB.Pixels, 0, height * stride);
             }
             // The grid spacing grows a little slower than the dab radius. It is wider over a flat
             // fill than over a copy of the source. For example, diameter 20 and smoothness 7 give
@@ -399,9 +399,9 @@ namespace App.Imaging
                         {
                             // Auto blends only where the kernel weight is within 32 of the
                             // coverage already recorded there. Other types always blend.
-                            if ((this.brushType != ImGearBrushType.Auto) || ((this.smoothness != 0) && ((weight >= (this.coverage[y, column] - 0x20)) && (weight <= (this.coverage[y, column] + 0x20)))))
+                            if ((this.brushType != ImGearBrushType.Sticker) || ((this.smoothness != 0) && ((weight >= (this.coverage[y, column] - 0x20)) && (weight <= (this.coverage[y, column] + 0x20)))))
                             {
-                                if (this.brushType == ImGearBrushType.Auto)
+                                if (this.brushType == ImGearBrushType.Sticker)
                                 {
                                     // For Auto the weight becomes 2048 plus 64 for each unit the
                                     // kernel exceeds the coverage. Over the ±32 window that gives
@@ -467,9 +467,9 @@ namespace App.Imaging
                                         break;
                                 }
                             }
-                            else if ((this.brushType == ImGearBrushType.Auto) && (weight > this.coverage[y, column]))
+                            else if ((this.brushType == ImGearBrushType.Sticker) && (weight > this.coverage[y, column]))
                             {
-                                Array.Copy(this.source.a, sourceOffset, destDIB.a, destOffset, channels);
+                                Array.Copy(this.source.Pixels, sourceOffset, destDIB.Pixels, destOffset, channels);
                                 this.coverage[y, column] = (ushort) weight;
                             }
                         }

@@ -21,7 +21,7 @@ namespace App.Imaging
         {
             // Works in place on the source buffer, so Blend overwrites the pixels that GetSum,
             // GetMin, GetMax and GetPixel read.
-            m_distdib = (byte[])m_srcdib.Data;
+            m_distdib = (byte[])m_srcdib.Pixels;
             m_maxOffset = m_distdib.Length;
         }
 

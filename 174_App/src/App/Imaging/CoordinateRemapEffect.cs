@@ -58,15 +58,16 @@ internal class CoordinateRemapEffect : ColorConversion.SourceRegion
       ArrayDIB src = (ArrayDIB)source;
       int width = source.Width;
       int height = source.Height;
-      dstDib = (ArrayDIB)ImGearDIB.a( width, height, src.ColorSpace, src.ChannelDepths, true);
+      dstDib = (ArrayDIB)ImGearDIB.Create( width, height, src.ColorSpace, src.ChannelDepths, true);
       // The copy puts the source into the new DIB, so pixels outside the rectangle keep their
       // values.
-      ImGearDIB.a(dstDib, src);
+      ImGearDIB.CopyAttributes(dstDib, src);
+      ImGearDIB.CopyPixels(dstDib, src);
       
       int srcOffset, dstOffset;
       int channelCount = src.ChannelCount;
       // Row stride in array elements, used to reach any source row directly.
-      int lineWidth = src.ct();
+      int lineWidth = src.GetRowStride();
       byte[] srcDataU8;
       short[] srcDataS16;
       int[] srcDataS32;
@@ -74,13 +75,13 @@ internal class CoordinateRemapEffect : ColorConversion.SourceRegion
       short[] dstDataS16;
       int[] dstDataS32;
       int bitDepth = src.BitsPerChannel;
-      SplitChannelArrays(bitDepth, src.a, dstDib.a, out srcDataU8, out srcDataS16, out srcDataS32, out dstDataU8, out dstDataS16, out dstDataS32);
+      SplitChannelArrays(bitDepth, src.Pixels, dstDib.Pixels, out srcDataU8, out srcDataS16, out srcDataS32, out dstDataU8, out dstDataS16, out dstDataS32);
       int[] srcXCoord = new int[source.Width];
       int[] srcYCoord = new int[source.Width];
 
       for(row = base.Top; row <= base.Bottom; row++)
          {
-         dstOffset = dstDib.q(row) + base.Left * channelCount;
+         dstOffset = dstDib.GetRowOffset(row) + base.Left * channelCount;
          GetSourceCoordinates(row, srcXCoord, srcYCoord);
          for(column = base.Left; column <= base.Right; column++, dstOffset += channelCount)
             {
@@ -131,20 +132,20 @@ internal class CoordinateRemapEffect : ColorConversion.SourceRegion
       RunLengthDib src = (RunLengthDib)source;
       int width = source.Width;
       int height = source.Height;
-      dstDib = (RunLengthDib)ImGearDIB.a( width, height, src.ColorSpace, src.ChannelDepths, true);
+      dstDib = (RunLengthDib)ImGearDIB.Create( width, height, src.ColorSpace, src.ChannelDepths, true);
       
       // Rows are padded to 32-bit boundaries: width 33 gives 8 bytes.
       int stride = (width + 31 & ~31) >> 3;
       byte[] bits = new byte[height * stride];
       int bitsOffset = 0;
-      int[] emptyRow = RowBits.a(width);
+      int[] emptyRow = PixelStorage.CreateEmptyRow(width);
       for(row = 0; row < height; row++)
          {
-         int[] runs = src.a[row];
+         int[] runs = src.RowRuns[row];
          // Empty rows are swapped for a blank run list before expansion.
-         if(RowBits.b(runs))
+         if (PixelStorage.IsUninitialized(runs))
             { runs = emptyRow; }
-         RowBits.a(runs, bits, bitsOffset, -1);
+         PixelStorage.a(runs, bits, bitsOffset, -1);
          bitsOffset += stride;
          }
 
@@ -189,7 +190,7 @@ internal class CoordinateRemapEffect : ColorConversion.SourceRegion
          runEnds[runCount++] = width;
          runEnds[runCount++] = width;
          runEnds[0] = runCount;
-         dstDib.a[row] = RowBits.b(runEnds);
+         dstDib.RowRuns[row] = PixelStorage.CompactRow(runEnds);
          }
       return dstDib;
       }

@@ -71,7 +71,7 @@ namespace App.Imaging
 			textureDepth = texture.BitsPerChannel;
 			textureSigned = texture.Signed;
 			midValue = 0;
-			textureData = ((ArrayDIB) texture).a;
+			textureData = ((ArrayDIB) texture).Pixels;
 			
 			switch (textureDepth)
 			{
@@ -111,7 +111,7 @@ namespace App.Imaging
 			
 			textureWidth = texture.Width;
 			textureHeight = texture.Height;
-			textureStride = ((ArrayDIB) texture).ct();
+			textureStride = ((ArrayDIB) texture).GetRowStride();
 			textureChannels = texture.ChannelCount;
 			// The depth is scaled for 8-bit data: 16-bit data divides by 256 here and by 65536
 			// again at the end.
@@ -440,8 +440,8 @@ namespace App.Imaging
 			
 			if (rotated)
 			{
-				column = a;
-				for (; column <= e; column++)
+				column = Left;
+				for (; column <= Right; column++)
 				{
 					// Rotates into wave space, shifts there, then rotates back to find the source
 					// pixel.
@@ -477,8 +477,8 @@ namespace App.Imaging
 			}
 			else
 			{
-				column = a;
-				for (; column <= e; column++)
+				column = Left;
+				for (; column <= Right; column++)
 				{
 					int columnIndex = column % columnPeriod;
 					int rowIndex = y % rowPeriod;
@@ -618,8 +618,8 @@ namespace App.Imaging
 			
 			int[] depths = new int[1]{16};
 			
-			ArrayDIB texture = (ArrayDIB) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
-			ushort[] pixels = (ushort[]) texture.a;
+			ArrayDIB texture = (ArrayDIB) ImGearDIB.Create(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), depths, true);
+			ushort[] pixels = (ushort[]) texture.Pixels;
 			
 			double rowStep = 65536.0 / height;
 			double rowLevel = 0;
@@ -627,9 +627,9 @@ namespace App.Imaging
 			int row;
 			for (row = 0; row < height / 2; row++)
 			{
-				int upperLeft = texture.q(row); // upper left
+				int upperLeft = texture.GetRowOffset(row); // upper left
 				int upperRight = upperLeft + width - 1; // upper right
-				int lowerLeft = texture.q(height - row - 1); // lower left
+				int lowerLeft = texture.GetRowOffset(height - row - 1); // lower left
 				int lowerRight = lowerLeft + width - 1; // lower right
 				int halfWay = upperLeft + width / 2; // half-way
 				
@@ -669,8 +669,8 @@ namespace App.Imaging
 				height++;
 			
 			int[] depths = new int[1]{16};
-			ArrayDIB texture = (ArrayDIB) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
-			ushort[] pixels = (ushort[]) texture.a;
+			ArrayDIB texture = (ArrayDIB) ImGearDIB.Create(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), depths, true);
+			ushort[] pixels = (ushort[]) texture.Pixels;
 			
 			// Each step is doubled so the ramp reaches full range at mid-image.
 			double rowStep = 65536.0 / height * 2;
@@ -682,8 +682,8 @@ namespace App.Imaging
 			int row;
 			for (row = 0; row < height / 2; row++)
 			{
-				int upper = texture.q(row); // upper left
-				int lower = texture.q(height - row - 1); // lower left
+				int upper = texture.GetRowOffset(row); // upper left
+				int lower = texture.GetRowOffset(height - row - 1); // lower left
 
 				int rowEnd = upper + width;
 				int halfWay = upper + width / 2; // half-way
@@ -733,10 +733,10 @@ namespace App.Imaging
 			
 			int[] depths = new int[1]{16};
 			
-			ArrayDIB texture = (ArrayDIB) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
-			ushort[] pixels = (ushort[]) texture.a;
+			ArrayDIB texture = (ArrayDIB) ImGearDIB.Create(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), depths, true);
+			ushort[] pixels = (ushort[]) texture.Pixels;
 			
-			int stride = texture.ct();
+			int stride = texture.GetRowStride();
 			// There are at most 10 nested rectangles, fewer on small textures; each outer ring is
 			// brighter by 3276.
 			int rings = Math.Min(10, Math.Min(width / 2, height / 2)); // circles radius
@@ -747,8 +747,8 @@ namespace App.Imaging
 			int ring;
 			for (ring = 0; ring < rings; ring++)
 			{
-				int first = texture.q(ring) + ring;
-				int second = texture.q(height - ring - 1) + ring;
+				int first = texture.GetRowOffset(ring) + ring;
+				int second = texture.GetRowOffset(height - ring - 1) + ring;
 
 				int end = first + width - 2 * ring;
 
@@ -761,8 +761,8 @@ namespace App.Imaging
 					second++;
 				}
 
-				first = texture.q(ring) + ring;
-				int right = texture.q(ring) + (width - ring - 1);
+				first = texture.GetRowOffset(ring) + ring;
+				int right = texture.GetRowOffset(ring) + (width - ring - 1);
 
 				// Ring sides run the full height from the ring's top row, so they overwrite the
 				// corners drawn above with the same level.
@@ -784,7 +784,7 @@ namespace App.Imaging
 		private static ImGearDIB CreateSmallZigZag(int width, int height)
 		{
 			int[] depths = new int[1]{16};
-			ArrayDIB texture = (ArrayDIB) ImGearDIB.a(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.IM_CS_GRAY_SCALE), depths, true);
+			ArrayDIB texture = (ArrayDIB) ImGearDIB.Create(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), depths, true);
 			((ImGearDIB) texture).Signed = false;
 
 			ImGearMosaicFillParams fill = new ImGearMosaicFillParams();
@@ -795,7 +795,7 @@ namespace App.Imaging
 
 			cell.Width = 5;
 			cell.Height = 5;
-			cell.Type = ImGearMosaicType.Square;
+			cell.Type = ImGearMosaicType.Cartesian;
 
 			border.Width = 2;
 			border.Height = 2;
@@ -804,9 +804,9 @@ namespace App.Imaging
 			border.Color[0] = 65535;
 			border.Opacity = 1;
 			
-			// Mosaic borders followed by an edge map give the fine zigzag relief.
-			MosaicFilter.a(texture, null, cell, border, null, 5, 0, 1, null);
-			EdgeMapEffect.b(texture, 3, 0, 1, null);
+			// Mosaic borders followed by a mean filter give the fine zigzag relief.
+			MosaicFilter.Mosaic(texture, null, cell, border, null, 5, 0, 1, null);
+			ColorConversion.Convolution.ApplyMeanFilter(texture, 3, 0, 1, null);
 			
 			return texture;
 		}

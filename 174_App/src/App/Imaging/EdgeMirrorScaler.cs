@@ -25,23 +25,23 @@ namespace App.Imaging
                 new ImGearRectangle(new ImGearPoint(chan.DIB.Width - 1, chan.DIB.Height - 1), centerPoint));
             // Flipping before and after the resize anchors each quadrant at the centre instead of
             // its outer corner.
-            ImGearProcessing.Flip(chan1, ImGearFlipModes.FlipVertical);
-            ImGearProcessing.Flip(chan1, ImGearFlipModes.FlipHorizontal);
-            ImGearProcessing.Flip(chan3, ImGearFlipModes.FlipVertical);
-            ImGearProcessing.Flip(chan2, ImGearFlipModes.FlipHorizontal);
+            ImGearProcessing.Flip(chan1, ImGearFlipModes.VERTICAL);
+            ImGearProcessing.Flip(chan1, ImGearFlipModes.HORIZONTAL);
+            ImGearProcessing.Flip(chan3, ImGearFlipModes.VERTICAL);
+            ImGearProcessing.Flip(chan2, ImGearFlipModes.HORIZONTAL);
             var resamp = new ImGearBicubicInterpolationOptions();
-            resamp.SetSmoothingFactorX(smoothCoeff);
-            resamp.SetSmoothingFactorY(smoothCoeff);
+            resamp.W0 = smoothCoeff;
+            resamp.W1 = smoothCoeff;
             // With border 0 the resize keeps the size, so only the smoothing changes the pixels.
             int border = 0;
             ImGearProcessing.Resize(chan1, chan1.DIB.Width - border, chan1.DIB.Height - border, resamp);
             ImGearProcessing.Resize(chan2, chan2.DIB.Width - border, chan2.DIB.Height - border, resamp);
             ImGearProcessing.Resize(chan3, chan3.DIB.Width - border, chan3.DIB.Height - border, resamp);
             ImGearProcessing.Resize(chan4, chan4.DIB.Width - border, chan4.DIB.Height - border, resamp);
-            ImGearProcessing.Flip(chan1, ImGearFlipModes.FlipVertical);
-            ImGearProcessing.Flip(chan1, ImGearFlipModes.FlipHorizontal);
-            ImGearProcessing.Flip(chan3, ImGearFlipModes.FlipVertical);
-            ImGearProcessing.Flip(chan2, ImGearFlipModes.FlipHorizontal);
+            ImGearProcessing.Flip(chan1, ImGearFlipModes.VERTICAL);
+            ImGearProcessing.Flip(chan1, ImGearFlipModes.HORIZONTAL);
+            ImGearProcessing.Flip(chan3, ImGearFlipModes.VERTICAL);
+            ImGearProcessing.Flip(chan2, ImGearFlipModes.HORIZONTAL);
 
             ImGearRasterProcessing.Merge(chan, chan1, 0, 0, ImGearMergeModes.OVER);
             ImGearRasterProcessing.Merge(chan, chan2, centerPoint.X, 0, ImGearMergeModes.OVER);
@@ -67,8 +67,8 @@ namespace App.Imaging
             var height = page.DIB.Height;
             var initialColorSpace = page.DIB.ColorSpace.Value;
 
-            if (initialColorSpace != ImGearColorSpaceIDs.Rgb)
-                ImGearRasterProcessing.ConvertColorSpace(page, new ImGearColorSpace(ImGearColorSpaceIDs.Rgb));
+            if (initialColorSpace != ImGearColorSpaceIDs.RGB)
+                ImGearRasterProcessing.ConvertColorSpace(page, new ImGearColorSpace(ImGearColorSpaceIDs.RGB));
 
             for (var i = 0; i < 3; i++)
             {
@@ -111,7 +111,7 @@ namespace App.Imaging
             ImGearRasterProcessing.Merge(page, sidePageRight, width - 1 - maxSize, 0, ImGearMergeModes.OVER);
             ImGearRasterProcessing.Merge(page, sidePageBottom, 0, height - 1 - maxSize, ImGearMergeModes.OVER);
 
-            if (initialColorSpace != ImGearColorSpaceIDs.Rgb)
+            if (initialColorSpace != ImGearColorSpaceIDs.RGB)
                 ImGearRasterProcessing.ConvertColorSpace(page, new ImGearColorSpace(initialColorSpace));
         }
 

@@ -112,7 +112,7 @@ namespace App.Imaging
 			// size.
 			filtSizeVert = filtSizeVert * 2;
 			ArrayDIB dst = new ArrayDIB(src_width + filtSizeVert, src_height + filtSizeVert, rSrc.ColorSpace, rSrc.ChannelDepths, true);
-			ImGearDIB.a(dst, rSrc);
+			ImGearDIB.CopyAttributes(dst, rSrc);
 			// The step is chosen so that the last of the pad entries reaches fraction 1. A pad of
 			// 1 would divide by zero, but a doubled size is at least 2.
 			double fracDis = 1.0 / (filtSizeVert-1);
@@ -186,7 +186,7 @@ namespace App.Imaging
 			{
 				for ( n = 0 ; n < src_width - filtSizeVert ; n++)
 				{
-                    Array.Copy(tmp_new.a, k * srcChannelCount, lineThing.a, n * srcChannelCount,srcChannelCount);
+                    Array.Copy(tmp_new.Data, k * srcChannelCount, lineThing.Data, n * srcChannelCount,srcChannelCount);
 				}
                 dst.UpdateRowFrom(filtSizeVert, k, lineThing);
                 dst.UpdateRowFrom(filtSizeVert, dst_height-1 - k, lineThing);

@@ -84,25 +84,25 @@ namespace App.Imaging
 
 			// For COLOR fill, prepares a full line of the fill colour. It stays zero-filled if
 			// color is null or its element type differs from the DIB's.
-			if ( fillStyle == ImGearShearFillStyle.COLOR )
+			if ( fillStyle == ImGearShearFillStyle.FillColor )
 			{
 				byte arrayElement = 0;
 				System.Type elementType;
 
-				if ( srcdib is RunEndDib)
+				if ( srcdib is RunLengthDib)
 				{
 					elementType = arrayElement.GetType();
 				}
 				else
 				{
-					elementType = ((ArrayDIB)srcdib).pixelArray.GetType().GetElementType();
+					elementType = ((ArrayDIB)srcdib).Pixels.GetType().GetElementType();
 				}
 
 				channelCount = srcdib.ChannelCount;
 
 				flippedArray = System.Array.CreateInstance(elementType, width*srcdib.ChannelCount);
 
-				if ( ((color != null) && ( color.pixelArray.GetType().GetElementType() == elementType )) )
+				if ( ((color != null) && ( color.Channels.GetType().GetElementType() == elementType )) )
 				{
 					// Copies only as many channels as both sides have; any extra DIB channels stay
 					// zero.
@@ -115,7 +115,7 @@ namespace App.Imaging
 
 					for (int i = 0; i < width; i++)
 					{
-						System.Array.Copy(color.pixelArray, 0, flippedArray, position, channelCount);
+						System.Array.Copy(color.Channels, 0, flippedArray, position, channelCount);
 						position += srcdib.ChannelCount;
 					}
 				}
@@ -130,7 +130,7 @@ namespace App.Imaging
 
 					// SHIFT limits the curve to -1..1, so the offset never exceeds one full line;
 					// the other styles keep only the fractional part and wrap at a full line.
-					if ( backgroundFillStyle == ImGearShearFillStyle.SHIFT )
+					if ( backgroundFillStyle == ImGearShearFillStyle.RepeatEdge )
 					{
 						if (curvePoints[i] >= 1.0)
 						{
@@ -162,7 +162,7 @@ namespace App.Imaging
 				{
 					double d;
 
-					if ( backgroundFillStyle == ImGearShearFillStyle.SHIFT )
+					if ( backgroundFillStyle == ImGearShearFillStyle.RepeatEdge )
 					{
 						if (curvePoints[i] >= 1.0)
 						{
@@ -205,15 +205,15 @@ namespace App.Imaging
 				
 				switch (backgroundFillStyle)
 				{
-					case ImGearShearFillStyle.WRAP:
+					case ImGearShearFillStyle.RepeatRaster:
 						System.Array.Copy(array, (width - offset) * bpp, flippedarray, 0, offset*bpp);
 						break;
 					
-					case ImGearShearFillStyle.MIRROR:
+					case ImGearShearFillStyle.NoChange:
 						System.Array.Copy(array, 0, flippedarray, 0, offset*bpp);
 						break;
 
-					case ImGearShearFillStyle.COLOR:
+					case ImGearShearFillStyle.FillColor:
 						System.Array.Copy(this.flippedArray, 0, flippedarray, 0, offset*bpp);
 						break;
 
@@ -238,15 +238,15 @@ namespace App.Imaging
 
 				switch ( backgroundFillStyle )
 				{
-					case ImGearShearFillStyle.WRAP:
+					case ImGearShearFillStyle.RepeatRaster:
 						System.Array.Copy(array, 0, flippedarray, (width - offset)*bpp, offset*bpp);
 						break;
 
-					case ImGearShearFillStyle.MIRROR:
+					case ImGearShearFillStyle.NoChange:
 						System.Array.Copy(array, (width - offset)*bpp, flippedarray, (width - offset)*bpp, offset*bpp);
 						break;
 
-					case ImGearShearFillStyle.COLOR:
+					case ImGearShearFillStyle.FillColor:
 						System.Array.Copy(this.flippedArray, 0, flippedarray, (width - offset)*bpp, offset*bpp);
 						break;
 
@@ -383,7 +383,7 @@ namespace App.Imaging
 
 					// Keeps the outer shift within one line so that Flip's copy lengths never
 					// become negative.
-					if ( backgroundFillStyle == ImGearShearFillStyle.SHIFT )
+					if ( backgroundFillStyle == ImGearShearFillStyle.RepeatEdge )
 					{
 						if ( sign > width )
 						{
@@ -395,13 +395,13 @@ namespace App.Imaging
 						}
 					}
 
-					Flip(array.pixelArray, flippedarray.pixelArray, width, count);
-					Flip(array.pixelArray, fracarray.pixelArray, width, sign);
-					Interpolate(flippedarray.pixelArray, fracarray.pixelArray, width, fraction);
+					Flip(array.Data, flippedarray.Data, width, count);
+					Flip(array.Data, fracarray.Data, width, sign);
+					Interpolate(flippedarray.Data, fracarray.Data, width, fraction);
 				}
 				else
 				{
-					Flip(array.pixelArray, flippedarray.pixelArray, width, curvePointsInt[i]);
+					Flip(array.Data, flippedarray.Data, width, curvePointsInt[i]);
 				}
 
 				dib.UpdateRowFrom(0, startingPosition + i, flippedarray);
@@ -435,7 +435,7 @@ namespace App.Imaging
 						fraction = - fraction;
 					}
 
-					if ( backgroundFillStyle == ImGearShearFillStyle.SHIFT )
+					if ( backgroundFillStyle == ImGearShearFillStyle.RepeatEdge )
 					{
 						if ( sign > height )
 						{
@@ -447,13 +447,13 @@ namespace App.Imaging
 						}
 					}
 
-					Flip(array.pixelArray, flippedarray.pixelArray, height, count);
-					Flip(array.pixelArray, fracarray.pixelArray, height, sign);
-					Interpolate(flippedarray.pixelArray, fracarray.pixelArray, height, fraction);
+					Flip(array.Data, flippedarray.Data, height, count);
+					Flip(array.Data, fracarray.Data, height, sign);
+					Interpolate(flippedarray.Data, fracarray.Data, height, fraction);
 				}
 				else
 				{
-					Flip(array.pixelArray, flippedarray.pixelArray, height, curvePointsInt[i]);
+					Flip(array.Data, flippedarray.Data, height, curvePointsInt[i]);
 				}
 
 				dib.UpdateColumnFrom(startingPosition + i, 0, flippedarray);

@@ -18,7 +18,7 @@ namespace App.Imaging
             int channel, int count, IImGearRectangle rect)
             : base(srcdib, fillParams, cellParams, borderParams, channel, count, rect)
         {
-            m_distdib = (int[])m_srcdib.Data;
+            m_distdib = (int[])m_srcdib.Pixels;
             m_maxOffset = m_distdib.Length;
         }
 

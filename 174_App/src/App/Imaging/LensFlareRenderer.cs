@@ -309,23 +309,23 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
         { 
             case 8:
                 if (((ImGearDIB)m_dib).Signed)
-                    m_8signedData  = (sbyte[])m_dib.Data;
+                    m_8signedData  = (sbyte[])m_dib.Pixels;
                 else
-                    m_8unsignedData= (byte[])m_dib.Data;
+                    m_8unsignedData= (byte[])m_dib.Pixels;
                 break;
 
             case 16:
                 if (((ImGearDIB)m_dib).Signed)
-                    m_16signedData = (short[])m_dib.Data;
+                    m_16signedData = (short[])m_dib.Pixels;
                 else
-                    m_16unsignedData=(ushort[])m_dib.Data;
+                    m_16unsignedData=(ushort[])m_dib.Pixels;
                 break;
                 
             case 32:
                 if (((ImGearDIB)m_dib).Signed)
-                    m_32signedData = (int[])m_dib.Data;
+                    m_32signedData = (int[])m_dib.Pixels;
                 else
-                    m_32unsignedData=(uint[])m_dib.Data;
+                    m_32unsignedData=(uint[])m_dib.Pixels;
                break;
         }
         // Per-channel limits: for 8 bits unsigned the range is 0..255, signed it is -128..127.
@@ -486,7 +486,7 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
     void ApplyPixelPacked8(int offset, double intensity, double[] rgbFill)
     {
         byte[] rgb = new byte[3];
-        BytePixelPacker.Unpack(m_8unsignedData, offset, rgb);
+        ColorConversion.ByteInverter.InvertPixelWithAlpha(m_8unsignedData, offset, rgb);
         double weight = (intensity > 1.0) ? 1.0 : intensity;
         for (int c = 0; c < 3; c++)
         {
@@ -498,7 +498,7 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
                 rgb[c] = (byte)v;
             }
         }
-        BytePixelPacker.Pack(rgb, m_8unsignedData, offset);
+        ColorConversion.ByteInverter.ConvertPixelToCmyk(rgb, m_8unsignedData, offset);
     }
 
     /// <summary>
@@ -507,7 +507,7 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
     void ApplyPixelPacked16(int offset, double intensity, double[] rgbFill)
     {
         ushort[] rgb = new ushort[3];
-        RgbUShortAccess.Read(m_16unsignedData, offset, rgb);
+        ColorConversion.UShortInverter.InvertUShortPixelWithAlpha(m_16unsignedData, offset, rgb);
         double weight = (intensity > 1.0) ? 1.0 : intensity;
         for (int c = 0; c < 3; c++)
         {
@@ -519,7 +519,7 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
                 rgb[c] = (ushort)v;
             }
         }
-        RgbUShortAccess.Write(rgb, m_16unsignedData, offset);
+        ColorConversion.UShortInverter.ConvertUShortPixelToCmyk(rgb, m_16unsignedData, offset);
     }
 
     /// <summary>
@@ -580,7 +580,7 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
 
         for(j=top; j<=bottom; j++) 
         {
-            int n = m_dib.RowOffset(j) + left*channelCount;
+            int n = m_dib.GetRowOffset(j) + left*channelCount;
             for(i=left; i<=right; i++) 
             {
                 int sqrDist = (i-x_center)*(i-x_center) + (j-y_center)*(j-y_center);
@@ -682,17 +682,17 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
 
         // Each edge is clamped into the selection bounds of the base class so the pixel loops stay
         // inside it.
-        if (left< a_left)   left = a_left;
-        else if (left> a_right) left = a_right;
+        if (left< Left)   left = Left;
+        else if (left> Right) left = Right;
  
-        if (top < a_top)    top  = a_top;
-        else if (top> a_bottom) top = a_bottom;
+        if (top < Top)    top  = Top;
+        else if (top> Bottom) top = Bottom;
  
-        if (right<a_left)   right= a_left;
-        else if (right>a_right) right=a_right;
+        if (right<Left)   right= Left;
+        else if (right>Right) right=Right;
  
-        if (bot<a_top)  bot  = a_top;
-        else if (bot>a_bottom)  bot = a_bottom;
+        if (bot<Top)  bot  = Top;
+        else if (bot>Bottom)  bot = Bottom;
  
         DrawCircleRadialAttenuation( left, top, right, bot, x, y, radius, s.rgbFill);
     }
@@ -713,7 +713,7 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
 
         for(j=top; j<=bot; j++)
         {
-            int l = m_dib.RowOffset(j)+left*channelCount;
+            int l = m_dib.GetRowOffset(j)+left*channelCount;
 
             for(i=left; i<=right; i++)
             {
@@ -771,17 +771,17 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
         int right = x + radius;
         int bot   = y + radius;
 
-        if (left< a_left)   left = a_left;
-        else if (left> a_right) left = a_right;
+        if (left< Left)   left = Left;
+        else if (left> Right) left = Right;
  
-        if (top < a_top)    top  = a_top;
-        else if (top> a_bottom) top = a_bottom;
+        if (top < Top)    top  = Top;
+        else if (top> Bottom) top = Bottom;
  
-        if (right<a_left)   right= a_left;
-        else if (right>a_right) right=a_right;
+        if (right<Left)   right= Left;
+        else if (right>Right) right=Right;
  
-        if (bot<a_top)  bot  = a_top;
-        else if (bot>a_bottom)  bot = a_bottom;
+        if (bot<Top)  bot  = Top;
+        else if (bot>Bottom)  bot = Bottom;
  
          DrawCircleConicalAttenuation(left,top,right, bot,
                            x, y, radius, s.rgbFill);
@@ -865,10 +865,10 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
                     double intensity,
                     double[] rgbFill)
     {
-        if( x < a_left || x > a_right || 
-            y < a_top  || y > a_bottom ) return;
+        if( x < Left || x > Right || 
+            y < Top  || y > Bottom ) return;
         
-        applyPixel( m_dib.RowOffset(y) + x*((ImGearDIB)m_dib).ChannelCount,
+        applyPixel( m_dib.GetRowOffset(y) + x*((ImGearDIB)m_dib).ChannelCount,
                       intensity, rgbFill );             /* Draw pixel */
     }
 
@@ -901,8 +901,8 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
                 f -= largest; 
                 y1+= i_dir_y;                   
             }
-            if( y1>=0 && y1<a_height &&         /* avoid overflow */
-                x1>=0 && x1<a_width ) 
+            if( y1>=0 && y1<Height &&         /* avoid overflow */
+                x1>=0 && x1<Width ) 
             {
                 DrawPixel(x1, y1,   alpha, rgbFill);   
             }
@@ -995,7 +995,7 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
 
         for(j=top; j<=bottom; j++) 
         {
-            int n = m_dib.RowOffset(j) + left*channelCount;
+            int n = m_dib.GetRowOffset(j) + left*channelCount;
 
             for(i=left; i<=right; i++) 
             {
@@ -1033,17 +1033,17 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
         int right = x + radius;
         int bottom = y + radius;
 
-        if (left< a_left)   left = a_left;
-        else if (left> a_right) left = a_right;
+        if (left< Left)   left = Left;
+        else if (left> Right) left = Right;
  
-        if (top < a_top)    top  = a_top;
-        else if (top> a_bottom) top = a_bottom;
+        if (top < Top)    top  = Top;
+        else if (top> Bottom) top = Bottom;
  
-        if (right<a_left)   right= a_left;
-        else if (right>a_right) right=a_right;
+        if (right<Left)   right= Left;
+        else if (right>Right) right=Right;
  
-        if (bottom<a_top)   bottom  = a_top;
-        else if (bottom>a_bottom)   bottom = a_bottom;
+        if (bottom<Top)   bottom  = Top;
+        else if (bottom>Bottom)   bottom = Bottom;
 
         DrawCircleWaveAttenuation(left, top, right, bottom, x, y,
                            innerRadius, radius, r.alpha * m_lensFlare.Factor);

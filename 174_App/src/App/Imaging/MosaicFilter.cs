@@ -10,7 +10,7 @@ namespace App.Imaging {
         /// </summary>
         public static ImageGear.Core.ImGearDIB Pixelate(ImageGear.Core.ImGearDIB dib, ImageGear.Processing.ImGearPixelateFillParams fillParams, ImageGear.Processing.ImGearPixelateCellParams cellParams, ImageGear.Processing.ImGearPixelateBorderParams borderParams, int xresolution, int yresolution, ImageGear.Core.IImGearRectangle region) {
             ArrayDIB dib2 = (ArrayDIB)dib;
-            PixelateFilterBase pixel = null;
+            PixelateDiffusionXfProcessor pixel = null;
             switch (dib2.BitsPerChannel) {
                 case 8:
                     pixel = new BytePixelateFilter(dib2, fillParams, cellParams, borderParams, xresolution, yresolution, region);
@@ -83,14 +83,14 @@ namespace App.Imaging {
                 switch (pixel.BitsPerChannel) {
                     case 8:
                         if (isSigned)
-                            return ((sbyte[])pixel.a)[channel];
-                        return ((byte[])pixel.a)[channel];
+                            return ((sbyte[])pixel.Channels)[channel];
+                        return ((byte[])pixel.Channels)[channel];
                     case 16:
                         if (isSigned)
-                            return ((short[])pixel.a)[channel];
-                        return ((ushort[])pixel.a)[channel];
+                            return ((short[])pixel.Channels)[channel];
+                        return ((ushort[])pixel.Channels)[channel];
                     default:
-                        return ((int[])pixel.a)[channel];
+                        return ((int[])pixel.Channels)[channel];
                 }
             }
 
@@ -317,7 +317,7 @@ namespace App.Imaging {
                     CreateBrush(BorderParams.Height);
                     // Only the Web type keeps the spoke angle for its rings, which gives polygonal
                     // rings joined at the spokes. Polar rings use 360 one-degree segments.
-                    if (CellParams.Type != ImageGear.Processing.ImGearMosaicType.Web) {
+                    if (CellParams.Type != ImageGear.Processing.ImGearMosaicType.Spiderweb) {
                         angleStep = Math.PI / 180.0;
                         angleCount = 360;
                     }
@@ -383,7 +383,7 @@ namespace App.Imaging {
             /// pass reads rows from the already blended image.
             /// </summary>
             public void Apply() {
-                if (CellParams.Type == ImageGear.Processing.ImGearMosaicType.Polar || CellParams.Type == ImageGear.Processing.ImGearMosaicType.Web)
+                if (CellParams.Type == ImageGear.Processing.ImGearMosaicType.Polar || CellParams.Type == ImageGear.Processing.ImGearMosaicType.Spiderweb)
                     DrawPolarCells();
                 else
                     DrawGridCells();
@@ -402,38 +402,38 @@ namespace App.Imaging {
                     ImageGear.Core.ImGearPixelArray[] rows = new ImageGear.Core.ImGearPixelArray[3];
 
                     switch (ShadowParams.Direction) {
-                        case ImageGear.Processing.ImGearDirection.Up:
+                        case ImageGear.Processing.ImGearDirection.North:
                             dx = 0;
                             dy = step;
                             break;
-                        case ImageGear.Processing.ImGearDirection.Right:
+                        case ImageGear.Processing.ImGearDirection.East:
                             dx = step;
                             dy = 0;
                             break;
-                        case ImageGear.Processing.ImGearDirection.Down:
+                        case ImageGear.Processing.ImGearDirection.South:
                             dx = 0;
                             dy = -step;
                             break;
-                        case ImageGear.Processing.ImGearDirection.Left:
+                        case ImageGear.Processing.ImGearDirection.West:
                             dx = -step;
                             dy = 0;
                             break;
-                        case ImageGear.Processing.ImGearDirection.UpRight:
+                        case ImageGear.Processing.ImGearDirection.NorthEast:
                             dx = step;
                             dy = step;
                             embossScale = 0.707;
                             break;
-                        case ImageGear.Processing.ImGearDirection.DownRight:
+                        case ImageGear.Processing.ImGearDirection.SouthEast:
                             dx = step;
                             dy = -step;
                             embossScale = 0.707;
                             break;
-                        case ImageGear.Processing.ImGearDirection.DownLeft:
+                        case ImageGear.Processing.ImGearDirection.SouthWest:
                             dx = -step;
                             dy = -step;
                             embossScale = 0.707;
                             break;
-                        case ImageGear.Processing.ImGearDirection.UpLeft:
+                        case ImageGear.Processing.ImGearDirection.NorthWest:
                             dx = -step;
                             dy = step;
                             embossScale = 0.707;
@@ -463,7 +463,7 @@ namespace App.Imaging {
                     for (int y = 0; y < Height; y++) {
                         int nextRow = y < Height - 1 ? y + 1 : Height - 1;
                         rows[2] = SourceDib.GetRowCopy(0, nextRow, Width);
-                        Emboss(y, rows[firstRow].a, rows[firstRow + dy].a, dx, xdec);
+                        Emboss(y, rows[firstRow].Data, rows[firstRow + dy].Data, dx, xdec);
                         rows[0] = rows[1];
                         rows[1] = rows[2];
                     }

@@ -118,14 +118,14 @@ internal class NoiseEffect : ColorConversion.SourceRegion
       int row;
       int bitsPerChannel = this.dibSource.BitsPerChannel;
       bool isSigned = this.dibSource.Signed;
-      ImGearColorSpaceIDs family = this.dibSource.ColorSpace.Value & ImGearColorSpaceIDs.FAMILY;
+      ImGearColorSpaceIDs family = this.dibSource.ColorSpace.Value & ImGearColorSpaceIDs.ColorMask;
       byte[] bytePixels = null;
       ushort[] wordPixels = null;
       int colorChannels;
       int offset;
 
-      // Lab data is unpacked into a temporary 3-channel row, processed and packed back.
-      if(family == ImGearColorSpaceIDs.LINEAR_LAB)
+      // CMYK data is unpacked into a temporary 3-channel RGB row, processed and packed back.
+      if(family == ImGearColorSpaceIDs.CMYK)
          {
          if(this.dibSource.BitsPerChannel == 16)
             { wordPixels = new ushort[base.Width * 3]; }
@@ -142,20 +142,20 @@ internal class NoiseEffect : ColorConversion.SourceRegion
       for(row = base.Top; row <= base.Bottom; row++)
          {
          // Start of the rectangle's first pixel within row row of the pixel array.
-         offset = dibSource.q(row) + base.Left * dibSource.ChannelCount;
+         offset = dibSource.GetRowOffset(row) + base.Left * dibSource.ChannelCount;
          
          if(bytePixels != null)
             {
-            BytePixelPacker.c((byte[])dibSource.a, offset, bytePixels, dibSource.ChannelCount, base.Width);
+            ColorConversion.ByteInverter.InvertRowsWithAlpha((byte[])dibSource.Pixels, offset, bytePixels, dibSource.ChannelCount, base.Width);
             // The temporary row is packed, so its stride equals its channel count.
             ProcessPixels(bytePixels, 0, colorChannels, colorChannels);
-            BytePixelPacker.a(bytePixels, (byte[])dibSource.a, offset, dibSource.ChannelCount, base.Width);
+            ColorConversion.ByteInverter.ConvertRowsToCmyk(bytePixels, (byte[])dibSource.Pixels, offset, dibSource.ChannelCount, base.Width);
             }
          else if(wordPixels != null)
             {
-            RgbUShortAccess.a((ushort[])dibSource.a, offset, wordPixels, dibSource.ChannelCount, base.Width);
+            ColorConversion.UShortInverter.InvertUShortRowsWithAlpha((ushort[])dibSource.Pixels, offset, wordPixels, dibSource.ChannelCount, base.Width);
             ProcessPixels(wordPixels, 0, colorChannels, colorChannels);
-            RgbUShortAccess.a(wordPixels, (ushort[])dibSource.a, offset, dibSource.ChannelCount, base.Width);
+            ColorConversion.UShortInverter.ConvertUShortRowsToCmyk(wordPixels, (ushort[])dibSource.Pixels, offset, dibSource.ChannelCount, base.Width);
             }
          else
             {
@@ -165,30 +165,30 @@ internal class NoiseEffect : ColorConversion.SourceRegion
                   {
                   if(isSigned)
                      { 
-                     this.ProcessPixels((sbyte[])dibSource.a, offset, colorChannels, dibSource.ChannelCount);
+                     this.ProcessPixels((sbyte[])dibSource.Pixels, offset, colorChannels, dibSource.ChannelCount);
                      break;
                      }
-                  this.ProcessPixels((byte[])dibSource.a, offset, colorChannels, dibSource.ChannelCount);
+                  this.ProcessPixels((byte[])dibSource.Pixels, offset, colorChannels, dibSource.ChannelCount);
                   break;
                   }
                case 16:
                   {
                   if(isSigned)
                      {
-                     this.ProcessPixels((short[])dibSource.a, offset, colorChannels, dibSource.ChannelCount);
+                     this.ProcessPixels((short[])dibSource.Pixels, offset, colorChannels, dibSource.ChannelCount);
                      break;
                      }
-                  this.ProcessPixels((ushort[])dibSource.a, offset, colorChannels, dibSource.ChannelCount);
+                  this.ProcessPixels((ushort[])dibSource.Pixels, offset, colorChannels, dibSource.ChannelCount);
                   break;
                   }
                case 32:
                   {
                   if(isSigned)
                      {
-                     this.ProcessPixels((int[])dibSource.a, offset, colorChannels, dibSource.ChannelCount);
+                     this.ProcessPixels((int[])dibSource.Pixels, offset, colorChannels, dibSource.ChannelCount);
                      break;
                      }
-                  this.ProcessPixels((uint[])dibSource.a, offset, colorChannels, dibSource.ChannelCount);
+                  this.ProcessPixels((uint[])dibSource.Pixels, offset, colorChannels, dibSource.ChannelCount);
                   break;
                   }
                }

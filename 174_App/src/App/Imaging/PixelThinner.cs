@@ -22,11 +22,11 @@ namespace App.Imaging
 	{
 		if(!IsGrayscale8Bit(dib))
 		{
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_FORMAT_NOT_SUPPORTED);
+			ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 		}
 		channelCount = 1;
 		bitDepth = 8;
-		ImGearRectangle area = RegionHelper.a(dib, rect);
+		ImGearRectangle area = ColorConversion.RectangleHelper.ResolveRectangle(dib, rect);
 		
 		int width = area.Width;
 		int height = area.Height;
@@ -71,7 +71,7 @@ namespace App.Imaging
 			// border stays zero.
 			for(int o = 1; o < k-1; o++)
 				for(int p = 1; p < j-1; p++)
-					n[o*j+p] = (byte)m.a.GetValue(l++);
+					n[o*j+p] = (byte)m.Data.GetValue(l++);
 		}
 		break;
 		default:
@@ -94,7 +94,7 @@ namespace App.Imaging
 			byte[]	n = (byte[])source;
 			for(int o = 1; o < k-1; o++)
 				for(int p = 1; p < j-1; p++)
-					m.a.SetValue(n[o*j+p], l++);
+					m.Data.SetValue(n[o*j+p], l++);
 		}
 		break;
 		default:
@@ -257,7 +257,7 @@ namespace App.Imaging
 		ImGearColorSpace cs = dib.ColorSpace;
 		int ecc=dib.ChannelCount;
 		int k = dib.BitDepth;
-		if(cs.Value != ImGearColorSpaceIDs.colorspaceGRAYSCALE || ecc != 1 || k != 8)
+		if(cs.Value != ImGearColorSpaceIDs.Grayscale || ecc != 1 || k != 8)
 			return false;
 		 return true;
 	}

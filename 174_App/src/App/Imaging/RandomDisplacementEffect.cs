@@ -29,7 +29,7 @@ internal class RandomDisplacementEffect : CoordinateRemapEffect
          {
          // Noise runs through a row filter and a column filter, so neighbouring displacements are
          // correlated rather than independent.
-         for(column = this.a; column <= this.e; column++)
+         for(column = this.Left; column <= this.Right; column++)
             {
             Double offset = rowSmoothingX.Filter(horizontalNoise.NextOffset(), column);
             srcX[column] = (int)(columnSmoothingX.Filter(offset, 0) + column);
@@ -38,7 +38,7 @@ internal class RandomDisplacementEffect : CoordinateRemapEffect
             }
          return;
          }
-      for(column = this.a; column <= this.e; column++)
+      for(column = this.Left; column <= this.Right; column++)
          {
          srcX[column] = column + horizontalNoise.NextOffset();
          srcY[column] = y + this.verticalNoise.NextOffset();

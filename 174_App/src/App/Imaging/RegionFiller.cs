@@ -261,16 +261,16 @@ namespace App.Imaging
 				switch (dib.BitsPerChannel)
 				{
 					case 8:
-						tempPixel8 = (byte[])tempPixel.ValuesUnsafe;
-						colorValues8 = (byte[])((ArrayDIB)dib).ValuesUnsafe;
+						tempPixel8 = (byte[])tempPixel.Channels;
+						colorValues8 = (byte[])((ArrayDIB)dib).Pixels;
 						break;
 					case 16:
-						tempPixel16 = (short[])tempPixel.ValuesUnsafe;
-						colorValues16 = (short[])((ArrayDIB)dib).ValuesUnsafe;
+						tempPixel16 = (short[])tempPixel.Channels;
+						colorValues16 = (short[])((ArrayDIB)dib).Pixels;
 						break;
 					case 32:
-						tempPixel32 = (int[])tempPixel.ValuesUnsafe;
-						colorValues32 = (int[])((ArrayDIB)dib).ValuesUnsafe;
+						tempPixel32 = (int[])tempPixel.Channels;
+						colorValues32 = (int[])((ArrayDIB)dib).Pixels;
 						break;
 				}
 			}
@@ -282,12 +282,12 @@ namespace App.Imaging
 				if (dib is RunLengthDib)
 				{
 					// For bitonal DIBs only channel 0 is set, from the bit at (i, j).
-					tempPixel[0] = ((RunLengthDib)dib).Pixel[i, j];
+					tempPixel[0] = ((RunLengthDib)dib).ReadPixel(i, j);
 				}
 				else
 				{
 					// Index[j] is the row offset; each pixel takes channelCount values from there.
-					int pos = ((ArrayDIB)dib).Index[j] + i * channelCount;
+					int pos = ((ArrayDIB)dib).GetRowOffset(j) + i * channelCount;
 					switch (dib.BitsPerChannel)
 					{
 						case 8:
@@ -342,7 +342,7 @@ namespace App.Imaging
 			int width = x.right - x.left + 1;
 			int height = x.bottom - x.top + 1;
 			// The full-page mask is cut down to the region's bounding box, offset by left and top.
-			RunLengthDib bitmap = ImGearROIMask.CreateBitmap(width, height, mask, x.left, x.top);
+			RunLengthDib bitmap = ImGearROIMask.FromBooleanGrid(width, height, mask, x.left, x.top);
 
 			return new ImGearROIMask(x.left, x.top, ImGearRasterPage.CreateFromDIB(bitmap));
 		}

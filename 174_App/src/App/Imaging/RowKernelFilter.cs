@@ -22,7 +22,7 @@ namespace App.Imaging
 	{
 		this.dib = dib;
 		this.displacement = displacement;
-		Type elementType = ((ArrayDIB)dib).a.GetType().GetElementType();
+		Type elementType = ((ArrayDIB)dib).Pixels.GetType().GetElementType();
 		accumulator = new ScanlineBuffer();
 		accumulator.Initialize(base.Width, this.displacement + 1, 0, elementType, dib.ChannelCount);
 		accumulator.ClearAllRows();
@@ -144,16 +144,16 @@ namespace App.Imaging
 			row++;
 			sourceIndex++;
 		}
-		for(row = base.Top; row <= f; row++)
+		for(row = base.Top; row <= Bottom; row++)
 		{
 			// Near the bottom no new row is loaded, so the last loaded row is reused.
-			if(row + half <= f)
+			if(row + half <= Bottom)
 				sourceRow.LoadRow(dib, base.Left, row + half);
 			AddQuarter(accumulator.rows[0], 0, sourceRow.rows[0], 0, base.Width);
 			AddQuarter(accumulator.rows[0], 0, sourceRow.rows[0], displacement * channels, base.Width);
 			AddQuarter(accumulator.rows[rowCount - 1], 0, sourceRow.rows[0], 0, base.Width);
 			AddQuarter(accumulator.rows[rowCount - 1], 0, sourceRow.rows[0], displacement * channels, base.Width);
-			Array.Copy(accumulator.rows[0], 0, output.a, 0, base.Width * dib.ChannelCount);
+			Array.Copy(accumulator.rows[0], 0, output.Data, 0, base.Width * dib.ChannelCount);
 			dib.UpdateRowFrom(base.Left, row, output);
 			// After the front row is written out, it is cleared and rotated so it can accumulate
 			// the row displacement + 1 ahead.

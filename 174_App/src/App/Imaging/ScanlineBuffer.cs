@@ -133,7 +133,7 @@ internal class ScanlineBuffer
       if(sourceY >= dib.Height)
          { sourceY = dib.Height - 1; }
       ImGearPixelArray pixels = dib.GetRowCopy(xLoc, sourceY, this.width);
-      Array.Copy(pixels.a, 0, row, depth * channelCount, this.width * channelCount);
+      Array.Copy(pixels.Data, 0, row, depth * channelCount, this.width * channelCount);
 
       for(int index = 0; index < depth; index++)
          {

@@ -19,7 +19,7 @@ namespace App.Imaging
             : base(srcdib, fillParams, cellParams, borderParams, channel, count, rect)
         {
             // Blend writes back into this same buffer that the read methods scan.
-            m_distdib = (short[])m_srcdib.Data;
+            m_distdib = (short[])m_srcdib.Pixels;
             m_maxOffset = m_distdib.Length;
         }
 

@@ -25,7 +25,7 @@ namespace App.Imaging
         private void DoRangeTransparent(ImGearRasterPage chan, byte[] lut, double radius)
         {
             ImGearRasterPage chan2 = (ImGearRasterPage)chan.Clone();
-            ImGearRasterProcessing.ConvertColorSpace(chan2, new ImGearColorSpace(ImGearColorSpaceIDs.Gray));
+            ImGearRasterProcessing.ConvertColorSpace(chan2, new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale));
             var chan2Cont = chan2.DIB.GetRaster(0).Content as byte[];
 
             var length = chan2Cont.Length;
@@ -36,7 +36,7 @@ namespace App.Imaging
             }
 
             // The alpha channel must exist before channel 3 is written.
-            ImGearRasterProcessing.ConvertColorSpace(chan, new ImGearColorSpace(ImGearColorSpaceIDs.RgbaI));
+            ImGearRasterProcessing.ConvertColorSpace(chan, new ImGearColorSpace(ImGearColorSpaceIDs.RGBA));
             ImGearRasterProcessing.GaussianBlur(chan2, radius);
 
             ImGearRasterProcessing.UpdateChannelFrom(new ImGearChannelRef(chan, 3), new ImGearChannelRef(chan2, 0));

@@ -30,7 +30,7 @@ public sealed class ImGearFrequencyProcessingVerifier
 		ImGearColorSpace cs = page.DIB.ColorSpace;
 		int		cc=page.DIB.ChannelCount;
 		int		bd = page.DIB.BitDepth;
-		if(cs.Value != ImGearColorSpaceIDs.colorspaceGRAYSCALE || cc != 1 || bd != 8)
+		if(cs.Value != ImGearColorSpaceIDs.Grayscale || cc != 1 || bd != 8)
 			return false;
 		
 		return true;
@@ -48,7 +48,7 @@ public sealed class ImGearFrequencyProcessingVerifier
 		ImGearColorSpace cs = page.DIB.ColorSpace;
 		int		cc=page.DIB.ChannelCount;
 		int		bd = page.DIB.BitDepth;
-		if(cs.Value != ImGearColorSpaceIDs.colorspaceGRAYSCALE || cc != 1 ||
+		if(cs.Value != ImGearColorSpaceIDs.Grayscale || cc != 1 ||
 			( bd != 8 && bd != 16 && bd != 32) )
 			return false;
 		
@@ -208,10 +208,10 @@ public sealed  class ImGearFrequencyProcessing
 		// This check runs before the format check, so an uninitialized library is reported even
 		// when the page would also be rejected.
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyLowPassFilter(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_FORMAT_NOT_SUPPORTED);
+			ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 		
 		FourierTransform.LowPassFilter obj = new FourierTransform.LowPassFilter(page, filterBrand, cutoffFrequency, filterOrder, rippleFactor);
 				
@@ -222,10 +222,10 @@ public sealed  class ImGearFrequencyProcessing
 		double cutoffFrequency, int filterOrder, double rippleFactor)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyHighPassFilter(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_FORMAT_NOT_SUPPORTED);
+			ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 
 		FourierTransform.HighPassFilter obj = new FourierTransform.HighPassFilter(page, filterBrand, cutoffFrequency, filterOrder, rippleFactor);
 				
@@ -236,10 +236,10 @@ public sealed  class ImGearFrequencyProcessing
 		double lowerCutoffFrequency, double higherCutoffFrequency, int filterOrder, double rippleFactor)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyBandPassFilter(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_FORMAT_NOT_SUPPORTED);
+			ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 
 		FourierTransform.BandPassFilter obj = new FourierTransform.BandPassFilter(page, filterBrand, lowerCutoffFrequency, higherCutoffFrequency, filterOrder, rippleFactor);
 				
@@ -250,10 +250,10 @@ public sealed  class ImGearFrequencyProcessing
 		double lowerCutoffFrequency, double higherCutoffFrequency, int filterOrder, double rippleFactor)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyBandStopFilter(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_FORMAT_NOT_SUPPORTED);
+			ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 
 		FourierTransform.BandStopOperation obj = new FourierTransform.BandStopOperation(page, filterBrand, lowerCutoffFrequency, higherCutoffFrequency, filterOrder, rippleFactor);
 				
@@ -264,10 +264,10 @@ public sealed  class ImGearFrequencyProcessing
 		double normalizer, bool addResultToOriginalPixels)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyConvolve(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_DATATYPE_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE);
 
 		FourierTransform.ConvolutionFilter.ApplyToRaster(page, matrix, matrixWidth, matrixHeight, normalizer, addResultToOriginalPixels);
 	}
@@ -278,10 +278,10 @@ public sealed  class ImGearFrequencyProcessing
 		bool useCenteredTransform)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyForwardFFT(value) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_IMGEAR_COMPLEX_OBJECT_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPLEX_OBJECT);
 
 		return FourierTransform.FftwTransform.Transform(value, ImGearTransformDirections.FORWARD, scalingMethod, useCenteredTransform);
 	}
@@ -291,10 +291,10 @@ public sealed  class ImGearFrequencyProcessing
 		bool useCenteredTransform)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyForwardFFTFromImage(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_DATATYPE_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE);
 
 		// The second constructor argument is null here, in every FromImage transform.
 		ImGearComplexObject value = new ImGearComplexObject(page, null);
@@ -307,10 +307,10 @@ public sealed  class ImGearFrequencyProcessing
 		bool useCenteredTransform)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyInverseFFT(value) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_IMGEAR_COMPLEX_OBJECT_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPLEX_OBJECT);
 
 		return FourierTransform.FftwTransform.Transform(value, ImGearTransformDirections.INVERSE, scalingMethod, useCenteredTransform);
 	}
@@ -320,10 +320,10 @@ public sealed  class ImGearFrequencyProcessing
 		bool useCenteredTransform)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyInverseFFTToImage(value) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_IMGEAR_COMPLEX_OBJECT_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPLEX_OBJECT);
 		
 		ImGearComplexObject cobj = FourierTransform.FftwTransform.Transform(value, ImGearTransformDirections.INVERSE, scalingMethod,useCenteredTransform);
 
@@ -338,10 +338,10 @@ public sealed  class ImGearFrequencyProcessing
 	public static ImGearComplexObject ForwardDCT(ImGearComplexObject value)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyForwardDCT(value) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_IMGEAR_COMPLEX_OBJECT_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPLEX_OBJECT);
 		
 		return FourierTransform.FrequencyTransforms.Dct2D(value, ImGearTransformDirections.FORWARD);
 	}
@@ -349,10 +349,10 @@ public sealed  class ImGearFrequencyProcessing
 	public static ImGearComplexObject ForwardDCTFromImage(ImGearPage page)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyForwardDCTFromImage(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_DATATYPE_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE);
 
 		ImGearComplexObject value = new ImGearComplexObject(page, null);
 
@@ -362,10 +362,10 @@ public sealed  class ImGearFrequencyProcessing
 	public static ImGearComplexObject InverseDCT(ImGearComplexObject value)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyInverseDCT(value) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_IMGEAR_COMPLEX_OBJECT_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPLEX_OBJECT);
 
 		return FourierTransform.FrequencyTransforms.Dct2D(value, ImGearTransformDirections.INVERSE);
 	}
@@ -373,10 +373,10 @@ public sealed  class ImGearFrequencyProcessing
 	public static ImGearPage InverseDCTToImage(ImGearComplexObject value)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyInverseDCTToImage(value) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_IMGEAR_COMPLEX_OBJECT_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPLEX_OBJECT);
 		
 		ImGearComplexObject cobj = FourierTransform.FrequencyTransforms.Dct2D(value, ImGearTransformDirections.INVERSE);
 		
@@ -389,10 +389,10 @@ public sealed  class ImGearFrequencyProcessing
 	public static ImGearComplexObject ForwardDST(ImGearComplexObject value)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyForwardDST(value) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_IMGEAR_COMPLEX_OBJECT_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPLEX_OBJECT);
 
 		return FourierTransform.FrequencyTransforms.Dst2D(value, ImGearTransformDirections.FORWARD);
 	}
@@ -400,10 +400,10 @@ public sealed  class ImGearFrequencyProcessing
 	public static ImGearComplexObject ForwardDSTFromImage(ImGearPage  page)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyForwardDSTFromImage(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_DATATYPE_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE);
 
 		ImGearComplexObject value = new ImGearComplexObject(page, null);
 
@@ -413,10 +413,10 @@ public sealed  class ImGearFrequencyProcessing
 	public static ImGearComplexObject InverseDST(ImGearComplexObject value)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyInverseDST(value) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_IMGEAR_COMPLEX_OBJECT_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPLEX_OBJECT);
 
 		return FourierTransform.FrequencyTransforms.Dst2D(value, ImGearTransformDirections.INVERSE);
 	}
@@ -424,10 +424,10 @@ public sealed  class ImGearFrequencyProcessing
 	public static ImGearPage InverseDSTToImage(ImGearComplexObject value)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyInverseDSTToImage(value) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_IMGEAR_COMPLEX_OBJECT_INVALID);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPLEX_OBJECT);
 		
 		ImGearComplexObject cobj = FourierTransform.FrequencyTransforms.Dst2D(value, ImGearTransformDirections.INVERSE);
 		
@@ -440,10 +440,10 @@ public sealed  class ImGearFrequencyProcessing
 		double wienerConstant)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyWienerRestore(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_FORMAT_NOT_SUPPORTED);
+			ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 
 		FourierTransform.WienerFilter obj = new FourierTransform.WienerFilter(page, spreadFunctionVector, spreadFunctionVectorSize, wienerConstant);
 				
@@ -456,10 +456,10 @@ public sealed  class ImGearFrequencyProcessing
 		double threshold)
 	{
 		if(!ImGearFrequencyProcessing.IsFFTWInitialized)
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_FREQ_FFTW_NOT_INITIALIZED);
+			ImGearException.ThrowError(ImGearErrorCodes.FFTW_NOT_INITIALIZED);
 		
 		if(!Verifier.CanApplyInverseRestore(page) )
-			ImGearException.ThrowError(ImGearErrorCodes.IERR_DIB_FORMAT_NOT_SUPPORTED);
+			ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 
 		FourierTransform.ThresholdInverseFilter obj = new FourierTransform.ThresholdInverseFilter(page, spreadFunctionVector, spreadFunctionVectorSize, threshold);
 				

@@ -42,7 +42,7 @@ namespace ImageGear.FreqIP
             if ((width < 0) || (height < 0))
             {
                 string str = "Invalid dimensions specified for ImGearComplexObject: [" + width.ToString() + ", " + height.ToString() + "]";
-                ImGearException.ThrowError(ImGearErrorCodes.InvalidParameter, str);
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, str);
             }
             this.Initialize(width, height);
         }
@@ -51,7 +51,7 @@ namespace ImageGear.FreqIP
         {
             if ((realPage == null) || realPage.DIB.IsEmpty())
             {
-                ImGearException.ThrowError(ImGearErrorCodes.InvalidParameter, "Invalid realPage parameter for ImGearComplexObject");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Invalid realPage parameter for ImGearComplexObject");
             }
             int realWidth = realPage.DIB.Width;
             int realHeight = realPage.DIB.Height;
@@ -64,7 +64,7 @@ namespace ImageGear.FreqIP
                 int imaginaryHeight = imaginaryPage.DIB.Height;
                 if ((realWidth != imaginaryWidth) || (realHeight != imaginaryHeight))
                 {
-                    ImGearException.ThrowError(ImGearErrorCodes.InvalidParameter, "realPage and imaginaryPage has different width/height for ImGearComplexObject");
+                    ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "realPage and imaginaryPage has different width/height for ImGearComplexObject");
                 }
                 hasImaginary = true;
             }
@@ -102,7 +102,7 @@ namespace ImageGear.FreqIP
         {
             if ((rowNumber < 0) || (rowNumber >= this.height))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.InvalidParameter, "row number is invalid");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "row number is invalid");
             }
             // Returns a view over the backing array starting at the row's first element, so writes
             // through it change this object.
@@ -113,7 +113,7 @@ namespace ImageGear.FreqIP
         {
             if ((rowNumber < 0) || (rowNumber >= this.height))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.InvalidParameter, "row number is invalid");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "row number is invalid");
             }
             return new ImGearArrayRef(this.imaginaryData, rowNumber * this.width);
         }
@@ -383,7 +383,7 @@ namespace ImageGear.FreqIP
                     return;
                 }
             }
-            ImGearException.ThrowError(ImGearErrorCodes.InvalidParameter, "Invalid conversion type for complex object");
+            ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Invalid conversion type for complex object");
         }
 
         /// <summary>
@@ -411,7 +411,7 @@ namespace ImageGear.FreqIP
         {
             if ((page == null) || page.DIB.IsEmpty())
             {
-                ImGearException.ThrowError(ImGearErrorCodes.InvalidParameter, "Page is invalid");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Page is invalid");
             }
             ImGearColorSpace colorSpace = page.DIB.ColorSpace;
             int channelCount = page.DIB.ChannelCount;
@@ -420,7 +420,7 @@ namespace ImageGear.FreqIP
             // Accepts only single-channel grayscale at 8, 16 or 32 bits.
             if (((isGray && (bitDepth != 8)) && ((bitDepth != 16) && (bitDepth != 0x20))) || !isGray)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.OnlyGrayscaleImageSupported);
+                ImGearException.ThrowError(ImGearErrorCodes.REQUIRE_8_16_32BIT_GRAYSCALE_1CHANNEL);
             }
             int pageWidth = page.DIB.Width;
             int pageHeight = page.DIB.Height;

@@ -42,10 +42,10 @@ namespace ImageGear.Processing
 		/// </summary>
 		void ComputeCellAverages() {		
 			int DIB_NUM_CHANNELS;
-			if (((ImGearPage)MainImage).DIB.ColorSpace.Value != ImGearColorSpaceIDs.indexed) {
+			if (((ImGearPage)MainImage).DIB.ColorSpace.Value != ImGearColorSpaceIDs.Indexed) {
 				OriginalColorSpace = ((ImGearPage)MainImage).DIB.ColorSpace.Value;
 				OriginalChannelDepths = ((ImGearPage)MainImage).DIB.ChannelDepths;
-				ImGearRasterProcessing.ConvertColorSpace(MainImage, new ImGearColorSpace(ImGearColorSpaceIDs.srgb));
+				ImGearRasterProcessing.ConvertColorSpace(MainImage, new ImGearColorSpace(ImGearColorSpaceIDs.RGB));
 				ImGearRasterProcessing.ChangeChannelDepths(MainImage, new int[] { 8, 8, 8 });
 			} else {
 				OriginalChannelDepths = ((ImGearPage)MainImage).DIB.ChannelDepths;
@@ -83,9 +83,9 @@ namespace ImageGear.Processing
 		public ImGearPicturizePreprocessedCollection(ImGearRasterPage mainImage, int cellWidth, int cellHeight, string[] cellFileNames)
         {
 			if (!ImGearEffects.Verifier.CanApplyPicturize(mainImage))
-				ImGearException.ThrowError(ImGearErrorCodes.BadDIB);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			if (cellFileNames == null)
-				ImGearException.ThrowError(ImGearErrorCodes.BadParameter, "File names list is empty");
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "File names list is empty");
 
 			CellImages = new ImGearRasterPage[cellFileNames.Length];
 			CellHeight = cellHeight;
@@ -124,9 +124,9 @@ namespace ImageGear.Processing
 					{
 						newHeight = CellHeight;
 					}
-					ImGearRasterProcessing.ConvertColorSpace((ImGearRasterPage)page, new ImGearColorSpace(ImGearColorSpaceIDs.rgb));
+					ImGearRasterProcessing.ConvertColorSpace((ImGearRasterPage)page, new ImGearColorSpace(ImGearColorSpaceIDs.RGB));
 					ImGearRasterProcessing.ChangeChannelDepths((ImGearRasterPage)page, new int[] { 8, 8, 8 });
-					ImGearProcessing.Resize(page, newWidth, newHeight, new ImGearInterpolationOptions(ImGearInterpolations.Bilinear, IGColorAliasModes.AverageBlock4x4));
+					ImGearProcessing.Resize(page, newWidth, newHeight, new ImGearInterpolationOptions(ImGearInterpolations.BILINEAR, global::A.FL.B));
 					ImGearProcessing.Crop(page, (newWidth - CellWidth) / 2, (newHeight - CellHeight) / 2, CellWidth, CellHeight);
 					CellImages[i] = (ImGearRasterPage)page;
 				}
@@ -145,7 +145,7 @@ namespace ImageGear.Processing
 		public ImGearPicturizePreprocessedCollection(ImGearRasterPage mainImage, int cellWidth, int cellHeight, ImGearRasterPage[] cellImages)
         {
 			if (!ImGearEffects.Verifier.CanApplyPicturize(mainImage))
-				ImGearException.ThrowError(ImGearErrorCodes.BadDIB);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 
 			CellImages = new ImGearRasterPage[cellImages.Length];
 			CellHeight = cellHeight;
@@ -167,7 +167,7 @@ namespace ImageGear.Processing
 				} else {
 					newHeight = CellHeight;
 				}
-				ImGearProcessing.Resize(page, newWidth, newHeight, new ImGearInterpolationOptions(ImGearInterpolations.Bilinear, IGColorAliasModes.AverageBlock4x4));
+				ImGearProcessing.Resize(page, newWidth, newHeight, new ImGearInterpolationOptions(ImGearInterpolations.BILINEAR, global::A.FL.B));
 				ImGearProcessing.Crop(page, (newWidth - CellWidth) / 2, (newHeight - CellHeight) / 2, CellWidth, CellHeight);
 				CellImages[i] = cellImages[i];
 			}		
@@ -243,11 +243,11 @@ namespace ImageGear.Processing
             for (int j = 0; j < cellImages.Length; j++)
             {
                 cellImages[j] = (ImGearRasterPage)((ImGearPage)collection.CellImages[j]).Clone();
-                ImGearProcessing.Resize(cellImages[j], compareWidth, compareHeight, new ImGearInterpolationOptions(ImGearInterpolations.NearestNeighbor, IGColorAliasModes.AverageBlock4x4));
+                ImGearProcessing.Resize(cellImages[j], compareWidth, compareHeight, new ImGearInterpolationOptions(ImGearInterpolations.NEAREST_NEIGHBOR, global::A.FL.B));
             }
             // Shrinks the main image so that each grid cell maps to exactly one compareWidth by
             // compareHeight block.
-            ImGearProcessing.Resize(mainImage, compareWidth * collection.ColumnCount, compareHeight * collection.RowCount, new ImGearInterpolationOptions(ImGearInterpolations.NearestNeighbor, IGColorAliasModes.AverageBlock4x4));
+            ImGearProcessing.Resize(mainImage, compareWidth * collection.ColumnCount, compareHeight * collection.RowCount, new ImGearInterpolationOptions(ImGearInterpolations.NEAREST_NEIGHBOR, global::A.FL.B));
             // The first channel is weighted by ColorMatchingFactor and the other two by its
             // complement.
             double[] channelWeights = new double[] { settings.ColorMatchingFactor, 1.0 - settings.ColorMatchingFactor, 
@@ -339,7 +339,7 @@ namespace ImageGear.Processing
 				PaintCell(col, row, bestImage, pictureFactor, colorFactor);
 			}
 			// Restores the main image's original colour space and depths.
-			if (((ImGearPage)result).DIB.ColorSpace.Value != ImGearColorSpaceIDs.indexed)
+			if (((ImGearPage)result).DIB.ColorSpace.Value != ImGearColorSpaceIDs.Indexed)
 			{
 				ImGearRasterProcessing.ConvertColorSpace(result, new ImGearColorSpace(collection.OriginalColorSpace));
 			}

@@ -196,7 +196,7 @@ namespace App.Imaging
 
 		public ByteHistogram(ArrayDIB dib) : base(dib)
 		{
-			output = (byte[])dib.a;
+			output = (byte[])dib.Pixels;
 		}
 
 		public override void SetBuffer(Array buffer)
@@ -224,7 +224,7 @@ namespace App.Imaging
 
 		public SByteHistogram(ArrayDIB dib) : base(dib)
 		{
-			output = (sbyte[])dib.a;
+			output = (sbyte[])dib.Pixels;
 		}
 
 		public override void SetBuffer(Array buffer)
@@ -251,7 +251,7 @@ namespace App.Imaging
 
 		public UShortHistogram(ArrayDIB dib) : base(dib)
 		{
-			output = (ushort[])dib.a;
+			output = (ushort[])dib.Pixels;
 		}
 
 		public override void SetBuffer(Array buffer)
@@ -277,7 +277,7 @@ namespace App.Imaging
 
 		public ShortHistogram(ArrayDIB dib) : base(dib)
 		{
-			output = (short[])dib.a;
+			output = (short[])dib.Pixels;
 		}
 
 		public override void SetBuffer(Array buffer)
@@ -341,43 +341,43 @@ namespace App.Imaging
             int channels = targetDib.ChannelCount;
 
             // Reading from and writing into the same raster, so the histogram works on a copy.
-            Array buffer = Array.CreateInstance(targetDib.a.GetType().GetElementType(), targetDib.a.Length);
-            System.Array.Copy(targetDib.a, 0, buffer, 0, buffer.Length);
+            Array buffer = Array.CreateInstance(targetDib.Pixels.GetType().GetElementType(), targetDib.Pixels.Length);
+            System.Array.Copy(targetDib.Pixels, 0, buffer, 0, buffer.Length);
             histogram.SetBuffer(buffer);
-            int stride = targetDib.ct();
+            int stride = targetDib.GetRowStride();
             // The window spans offsets -half+1 to +half. For example, windowSize 4 or 5 gives half
             // 2, offsets -1..+2, four samples per side.
             int half = windowSize / 2;
 
-            for (int row = b; row <= f; ++row)
+            for (int row = Top; row <= Bottom; ++row)
             {
                 for (int channel = 0; channel < channels; ++channel)
                 {
                     // Output index of the first column in this row and channel. It advances by one
                     // pixel, i.e. by the channel count, per column.
-                    int target = targetDib.q(row) + channel;
+                    int target = targetDib.GetRowOffset(row) + channel;
                     histogram.Reset();
                     int top = -half + 1 + row;
                     int bottom = half + row;
                     int left = -half + 1 + base.Left;
                     int right = half + base.Left;
-                    for (int column = base.Left; column <= e; ++column)
+                    for (int column = base.Left; column <= Right; ++column)
                     {
                         // After the first column the window slides by one. The column that just
                         // left is removed and the new right column is added, both clamped to the
                         // rectangle.
                         int removedColumn = left <= base.Left ? base.Left : left - 1;
-                        int addedColumn = right > e ? e : right;
+                        int addedColumn = right > Right ? Right : right;
                         for (int y = top; y <= bottom; ++y)
                         {
-                            int clampedRow = y < b ? b : (y > f ? f : y);
+                            int clampedRow = y < Top ? Top : (y > Bottom ? Bottom : y);
                             // The first column of each row fills the whole window from scratch
                             // after Reset.
                             if (column == base.Left)
                             {
                                 for (int x = left; x <= right; ++x)
                                 {
-                                    int clampedColumn = x < base.Left ? base.Left : (x > e ? e : x);
+                                    int clampedColumn = x < base.Left ? base.Left : (x > Right ? Right : x);
                                     histogram.Add(clampedRow * stride + clampedColumn * channels + channel);
                                 }
                             }

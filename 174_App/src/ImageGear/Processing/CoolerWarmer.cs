@@ -162,7 +162,7 @@ namespace ImageGear.Processing
                 DoLut(chan, PrepareSRgbInversePowerLUT());
 
             // The matrix must run on linear values, so it sits between the two tables.
-            ImGearRasterProcessing.ConvertColorSpace(chan, new ImGearColorSpace(ImGearColorSpaceIDs.Rgb), matrix.GetValues());
+            ImGearRasterProcessing.ConvertColorSpace(chan, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), matrix.GetValues());
 
             if (chan.DIB.BitDepth == 24)
                 DoLut(chan, PrepareSRgbPowerLUT8());

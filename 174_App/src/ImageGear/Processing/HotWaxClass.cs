@@ -16,8 +16,8 @@ namespace ImageGear.Processing
             var initialColorSpace = page.DIB.ColorSpace;
             var bitDepths = page.DIB.ChannelDepths;
 
-            if (initialColorSpace.Value != ImGearColorSpaceIDs.Rgb)
-                ImGearRasterProcessing.ConvertColorSpace(page, new ImGearColorSpace(ImGearColorSpaceIDs.Rgb));
+            if (initialColorSpace.Value != ImGearColorSpaceIDs.RGB)
+                ImGearRasterProcessing.ConvertColorSpace(page, new ImGearColorSpace(ImGearColorSpaceIDs.RGB));
 
             if (bitDepths[0] != 8)
             {
@@ -167,7 +167,7 @@ namespace ImageGear.Processing
                 }
             }
 
-            if (initialColorSpace.Value != ImGearColorSpaceIDs.Rgb)
+            if (initialColorSpace.Value != ImGearColorSpaceIDs.RGB)
                 ImGearRasterProcessing.ConvertColorSpace(page, initialColorSpace);
 
             if (bitDepths[0] != 8)

@@ -3,6 +3,7 @@ using System;
 using ImageGear.Core;
 using App.Imaging;
 using BagOperations;
+using ColorConversion;
 
 namespace ImageGear.Processing
 {
@@ -26,7 +27,7 @@ namespace ImageGear.Processing
         {
             if(!ImGearEffects.Verifier.ValidatePage(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_GENERIC, "Invalid page specified. It must be non-null and have allocated image.");
+                ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Invalid page specified. It must be non-null and have allocated image.");
             }
         }
 
@@ -52,7 +53,7 @@ namespace ImageGear.Processing
         static public void Solarize(ImGearRasterPage page, Int32 threshold)
         {
 			ImGearEffects.CheckPage(page);
-            ImGearEffects.Solarize(page, threshold, ImGearContrastModes.CONTRAST_MODE_LUMINOSITY, new ImGearChannelRange(page.DIB.ColorSpace, ImGearChannelGroups.GROUP_ALL_SUPPORTED), new ImGearContrastOptions());
+            ImGearEffects.Solarize(page, threshold, ImGearContrastModes.PIXEL, new ImGearChannelRange(0, page.DIB.ChannelCount), new ImGearContrastOptions());
         }
 
         /// <summary>
@@ -62,7 +63,7 @@ namespace ImageGear.Processing
         static public void Solarize(ImGearRasterPage page, Int32 threshold, ImGearContrastModes mode, ImGearChannelRange channels)
         {
 			ImGearEffects.CheckPage(page);
-            ImGearEffects.Solarize(page, threshold, ImGearContrastModes.CONTRAST_MODE_LUMINOSITY, channels, new ImGearContrastOptions());
+            ImGearEffects.Solarize(page, threshold, ImGearContrastModes.PIXEL, channels, new ImGearContrastOptions());
         }
 
         /// <summary>
@@ -77,13 +78,13 @@ namespace ImageGear.Processing
         /// <param name="channels">Bands that need to be processed.</param>
         /// <param name="options">Some options for the exposure contrast filter.</param>
         /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Solarize, the exception with
-        /// ImGearErrorCodes.ERR_INVALID_FORMAT error code will be generated.</exception>
+        /// ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB error code will be generated.</exception>
         static public void Solarize(ImGearRasterPage page, Int32 threshold, ImGearContrastModes mode, ImGearChannelRange channels, ImGearContrastOptions options)
         {
 			ImGearEffects.CheckPage(page);
             if (!ImGearEffects.Verifier.CanApplySolarize(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             // The next block picks one of two ways to honour a region of interest. With no ROI,
@@ -117,17 +118,17 @@ namespace ImageGear.Processing
             // runs on the source page, not on page1.
             if (!options.IgnoreDICOMDisplaySettings)
             {
-                page.eo();
+                page.ApplyDicomDisplaySettings();
             }            
 
             // The filter result replaces the DIB of page1. When there is no mask ROI, page1 is the
             // page, so the change lands in place.
-            page1.a(PixelOperations.a(page1.DIB, threshold, channels.Start, channels.Count, (IImGearRectangle)rect, true));
+            page1.InternalDIB = ContrastProcessor.ApplyNegate(page1.DIB, threshold, channels.Start, channels.Count, (IImGearRectangle)rect, true);
 			// The two pages differ only in the mask-ROI case. The processed duplicate is then
 			// passed back to the source page.
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
         }
 
@@ -137,12 +138,12 @@ namespace ImageGear.Processing
         /// <param name="page">Processed image page.</param>
         /// <param name="strength">Factor for the saturation.</param>
         /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Boost, the exception with
-        /// ImGearErrorCodes.ERR_INVALID_FORMAT error code will be generated.</exception>
+        /// ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB error code will be generated.</exception>
         static public void Boost(ImGearRasterPage page, Double strength)
         {
             if (!ImGearEffects.Verifier.CanApplyBoost(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
             // Factors below 1 are raised to 1, so this method never lowers saturation. For
             // example, 0.4 behaves exactly like 1.
@@ -163,19 +164,19 @@ namespace ImageGear.Processing
         /// <param name="noise">Specifies the level of noise.</param>
         /// <param name="borderWidth">Specifies the width of the smooth border.</param>
         /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.NightVision, the exception with
-        /// ImGearErrorCodes.ERR_INVALID_FORMAT error code will be generated.</exception>
+        /// ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB error code will be generated.</exception>
         static public void NightVision(ImGearRasterPage page, ImGearNightVisionPresets preset, Int32 borderWidth, double noise)
         {
             if (!ImGearEffects.Verifier.CanApplyNightVision(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
             // Each preset builds a soft-edged shape sized from the page, picks an inside and an
             // outside colour, and calls ApplyNightVisionMask. A preset value not listed here falls
             // through and leaves the page unchanged.
             switch (preset)
             {
-                case ImGearNightVisionPresets.NVP_BINOCULAR:
+                case ImGearNightVisionPresets.Binoculars:
                     ImGearBinocular bin = new ImGearBinocular();
                     Int32 height = page.DIB.Height;
                     Int32 width = page.DIB.Width;
@@ -430,7 +431,7 @@ namespace ImageGear.Processing
         {
             if (!ImGearEffects.Verifier.CanApplySpotlights(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
             // The colour space and a cloned depth array are captured before the page is converted
             // to RGB8. They describe the format the caller's light colours are given in.
@@ -477,7 +478,7 @@ namespace ImageGear.Processing
         {
             if (!ImGearEffects.Verifier.CanApplySpotlights(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
             ImGearColorSpace colorSpace = page.DIB.ColorSpace;
             Int32[] channelDepths = (Int32[])page.DIB.ChannelDepths.Clone();
@@ -515,12 +516,12 @@ namespace ImageGear.Processing
         /// <param name="smoothFactor">Parameter specifies the smoothing factor.</param>
         /// <param name="fillColor">Parameter specifies the filling color for the Vignette.</param>
         /// <param name="fillInside">Parameter specifies whether the shape should be filled with the color or everything else besides the shape should be filled.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Vignette, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT error code will be generated.</exception>
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Vignette, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB error code will be generated.</exception>
         static public void Vignette(ImGearRasterPage page, IImGearShape shape, Int32 smoothWidth, Double smoothFactor, ImGearPixel fillColor, bool fillInside)
         {
             if (!ImGearEffects.Verifier.CanApplyVignette(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             // Opacity grows with the square of the smoothing factor. A factor of 0.5 gives 1, 1
@@ -605,12 +606,12 @@ namespace ImageGear.Processing
         /// <param name="noiseAmount">Level of noise.</param>
         /// <param name="saturationAmount">Toy effect saturation amount.</param>
         /// <param name="fisheyeAmount">Toy effect fisheye amount.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.ToyCamera, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT error code will be generated.</exception>
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.ToyCamera, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB error code will be generated.</exception>
         static public void ToyCamera(ImGearRasterPage page, Int32 vignetteRadius, Int32 vignetteWidth, Double vignetteDarkness, Int32 vignetteBlur, Double noiseAmount, Double saturationAmount, Double fisheyeAmount)
         {
             if (!ImGearEffects.Verifier.CanApplyToyCamera(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
             TemporaryPageConverter icsaver = new TemporaryPageConverter(page, "RGB8");
             RowRenderer imGearSmooth = null;
@@ -658,12 +659,12 @@ namespace ImageGear.Processing
         /// <param name="redScale">Red scale.</param>
         /// <param name="blueScale">Blue scale.</param>
         /// <param name="centerPoint">Point of origin for pinch.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RemoveChromaticAberration, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT error code will be generated.</exception>
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RemoveChromaticAberration, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB error code will be generated.</exception>
         static public void RemoveChromaticAberration(ImGearRasterPage page, Double redScale, Double blueScale, ImGearPoint centerPoint)
         {
             if (!ImGearEffects.Verifier.CanApplyRemoveChromaticAberration(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             TemporaryPageConverter icsaver = new TemporaryPageConverter(page, "RGB8");
@@ -708,12 +709,12 @@ namespace ImageGear.Processing
         /// <param name="page">Source image page.</param>
         /// <param name="sourceWhiteXY">Source white point coordinates.</param>
         /// <param name="destinationWhiteXY">Destination white point coordinates.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.AdjustWhiteBalance, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT error code will be generated.</exception>
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.AdjustWhiteBalance, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB error code will be generated.</exception>
         static public void AdjustWhiteBalance(ImGearRasterPage page, ImGearDoublePoint sourceWhiteXY, ImGearDoublePoint destinationWhiteXY)
         {
             if (!ImGearEffects.Verifier.CanApplyAdjustWhiteBalance(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             TemporaryPageConverter icsaver = new TemporaryPageConverter(page, "RGB8");
@@ -731,12 +732,12 @@ namespace ImageGear.Processing
         /// <param name="page">Source image page.</param>
         /// <param name="sourceWhite">Source white point.</param>
         /// <param name="destinationWhite">Destination white point.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.AdjustWhiteBalance, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT error code will be generated.</exception>
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.AdjustWhiteBalance, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB error code will be generated.</exception>
         static public void AdjustWhiteBalance(ImGearRasterPage page, ImGearWhiteBalancePreset sourceWhite, ImGearWhiteBalancePreset destinationWhite)
         {
             if (!ImGearEffects.Verifier.CanApplyAdjustWhiteBalance(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             TemporaryPageConverter icsaver = new TemporaryPageConverter(page, "RGB8");
@@ -757,12 +758,12 @@ namespace ImageGear.Processing
         /// <param name="page">Source image page.</param>
         /// <param name="radius">Radius of curvature.</param>
         /// <param name="fillColor">Parameter specifies filling color for the round corners.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RoundCorners, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT error code will be generated.</exception>
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RoundCorners, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB error code will be generated.</exception>
         static public void RoundCorners(ImGearRasterPage page, Int32 radius, ImGearPixel fillColor)
         {
             if (!ImGearEffects.Verifier.CanApplyRoundCorners(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             ImGearRoundedRectangle rectangle = new ImGearRoundedRectangle();
@@ -783,13 +784,13 @@ namespace ImageGear.Processing
         /// <param name="page">Source image page.</param>
         /// <param name="color1">Color to use for shadows.</param>
         /// <param name="color2">Color to use for highlights.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Duotone, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Duotone, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         static public void Duotone(ImGearRasterPage page, ImGearPixel color1, ImGearPixel color2)
         {
             if (!ImGearEffects.Verifier.CanApplyDuotone(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             // The page's original format is captured before conversion. Both colours are cloned
@@ -819,7 +820,7 @@ namespace ImageGear.Processing
         {
             if (!ImGearEffects.Verifier.CanApplySepia(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             ImGearColorSpace colorSpace = page.DIB.ColorSpace;
@@ -845,7 +846,7 @@ namespace ImageGear.Processing
         {
             if (!ImGearEffects.Verifier.CanApplyHotWax(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             ImGearColorSpace colorSpace = page.DIB.ColorSpace;
@@ -879,7 +880,7 @@ namespace ImageGear.Processing
 		/// Checker, which stop filladge of ROI. 
 		/// </param>
 		/// <exception cref="ImGearException">
-		/// If pixel format of page cannot be processed by ImGearEffects.DetectArea, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+		/// If pixel format of page cannot be processed by ImGearEffects.DetectArea, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.
 		/// </exception>		
 		static public void DetectArea(ImGearRasterPage page, ImGearPoint point, IImGearPixelChecker checker)
@@ -887,7 +888,7 @@ namespace ImageGear.Processing
 		    // Region detection shares the format check used by ProcessArea.
 		    if (!ImGearEffects.Verifier.CanApplyProcessArea(page))
 		    {
-		        ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+		        ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 		    }
 		    // The detected region replaces any ROI already on the page. The mask is grown from
 		    // point until checker stops it.
@@ -903,13 +904,13 @@ namespace ImageGear.Processing
 		/// <param name="processor">
 		/// Processor of pixels.
 		/// </param>
-		/// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.ProcessArea, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+		/// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.ProcessArea, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void ProcessArea(ImGearRasterPage page, IImGearPixelProcessor processor)
 		{
 		    if (!ImGearEffects.Verifier.CanApplyProcessArea(page))
 		    {
-		        ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+		        ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 		    }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -932,11 +933,11 @@ namespace ImageGear.Processing
 
 		    // The processor runs over page1. That is either the page with rect limiting it, or the
 		    // mask duplicate processed whole.
-		    PixelOperations.a((ImGearDIB)page1.DIB, processor, (IImGearRectangle)rect);
+		    ContrastProcessor.ApplyPixelProcessor((ImGearDIB)page1.DIB, processor, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -947,13 +948,13 @@ namespace ImageGear.Processing
         /// <param name="fillParameters">Parameters specifies fill parameters.</param>
         /// <param name="cellParameters">Parameters specifies parameters of each cell.</param>
         /// <param name="borderParameters">Parameters specifies parameters of each border.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Pixelate, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Pixelate, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>		
         static public void Pixelate(ImGearRasterPage page, ImGearPixelateFillParams fillParameters, ImGearPixelateCellParams cellParameters, ImGearPixelateBorderParams borderParameters)
 		{
             if (!ImGearEffects.Verifier.CanApplyMosaic(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -976,11 +977,11 @@ namespace ImageGear.Processing
 			
 			// The last three arguments are 0, −1 and the ROI rectangle. Pixelate passes one fewer
 			// argument than Mosaic below.
-			page1.a(MosaicFilter.a(page1.DIB, fillParameters, cellParameters, borderParameters, 0, -1, (IImGearRectangle)rect));
+			page1.InternalDIB = MosaicFilter.Pixelate(page1.DIB, fillParameters, cellParameters, borderParameters, 0, -1, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 		
@@ -992,13 +993,13 @@ namespace ImageGear.Processing
         /// <param name="cellParameters">Parameters specifies parameters of each cell.</param>
         /// <param name="borderParameters">Parameters specifies parameters of each border.</param>
 		/// <param name="shadowParameters">Parameters specifies parameters of each shadow.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Mosaic, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Mosaic, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>	
 		static public void Mosaic(ImGearRasterPage page, ImGearMosaicFillParams fillParameters, ImGearMosaicCellParams cellParameters, ImGearMosaicBorderParams borderParameters, ImGearMosaicShadowParams shadowParameters)
 		{
             if (!ImGearEffects.Verifier.CanApplyMosaic(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1042,11 +1043,11 @@ namespace ImageGear.Processing
 			
 			// Mosaic passes 5 before the trailing 0, −1 and rectangle. Pixelate has no such
 			// argument.
-			page1.a(MosaicFilter.a(((ImGearDIB)page1.DIB), fillParameters, parameters2, borderParameters, shadowParameters, 5d, 0, -1, (IImGearRectangle)rect));
+			page1.InternalDIB = MosaicFilter.Mosaic(((ImGearDIB)page1.DIB), fillParameters, parameters2, borderParameters, shadowParameters, 5d, 0, -1, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 		
@@ -1059,13 +1060,13 @@ namespace ImageGear.Processing
         /// <param name="strength">Parameter specifies the strength of the pinch.</param>
         /// <param name="interpolate">Parameter specifies whether interpolation is used.</param>
         /// <param name="color">Parameter specifies the edge color.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Pinch, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Pinch, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void Pinch(ImGearRasterPage page, ImGearPoint center, Int32 radius, float strength, bool interpolate, ImGearPixel color)
 		{
             if (!ImGearEffects.Verifier.CanApplyPinch(page, interpolate))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1092,11 +1093,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-			page1.a(ExponentialFalloffOperation.Apply(((ImGearDIB)page1.DIB), center, radius, strength, interpolate, color, 0, -1, (IImGearRectangle)rect));
+			page1.InternalDIB = ExponentialFalloffOperation.Apply(((ImGearDIB)page1.DIB), center, radius, strength, interpolate, color, 0, -1, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 		
@@ -1110,13 +1111,13 @@ namespace ImageGear.Processing
         /// <param name="horizontal">Parameter specifies whether the cylinder is horizontal or vertical.</param>
         /// <param name="interpolate">Parameter specifies whether interpolation is used.</param>		
 		/// <param name="color">To specifies the filling color that will be used to fill the edges.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.WarpCylinder, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.WarpCylinder, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>	
 		static public void WarpCylinder(ImGearRasterPage page, Int32 distance, Int32 radius, Int32 height, bool horizontal, bool interpolate, ImGearPixel color)
 		{
             if (!ImGearEffects.Verifier.CanApplyCylinder(page, interpolate))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1144,11 +1145,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-			page1.a(AxisWaveOperation.Apply(((ImGearDIB)page1.DIB), distance, radius, height, horizontal, interpolate, color, 0, -1, (IImGearRectangle)rect));
+			page1.InternalDIB = AxisWaveOperation.Apply(((ImGearDIB)page1.DIB), distance, radius, height, horizontal, interpolate, color, 0, -1, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 		
@@ -1161,13 +1162,13 @@ namespace ImageGear.Processing
         /// <param name="height">Parameter specifies a height parameter.</param>
         /// <param name="interpolate">Parameter specifies whether interpolation is used.</param>
 		/// <param name="color">To specifies the filling color that will be used to fill the edges.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.WarpSphere, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.WarpSphere, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void WarpSphere(ImGearRasterPage page, ImGearPoint center, Int32 radius, Int32 height, bool interpolate, ImGearPixel color)
 		{
             if (!ImGearEffects.Verifier.CanApplySphere(page, interpolate))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1192,11 +1193,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 			
-			page1.a(RadialWaveOperation.Apply(((ImGearDIB)page1.DIB), center, radius, height, interpolate, color, 0, -1, (IImGearRectangle)rect));
+			page1.InternalDIB = RadialWaveOperation.Apply(((ImGearDIB)page1.DIB), center, radius, height, interpolate, color, 0, -1, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -1210,14 +1211,14 @@ namespace ImageGear.Processing
         /// <param name="radiusY">Parameter specifies the y radius of parabolic transformation.</param>
         /// <param name="interpolate">Parameter specifies whether interpolation is used.</param>
 		/// <param name="color">To specifies the filling color that will be used to fill the edges.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.WarpParabolic, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.WarpParabolic, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void WarpParabolic(ImGearRasterPage page, ImGearPoint center, float strength, Int32 radiusX, Int32 radiusY, bool interpolate, ImGearPixel color)
 		{
             // The parabolic warp uses the same format check as Pinch.
             if (!ImGearEffects.Verifier.CanApplyPinch(page, interpolate))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1241,11 +1242,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 			
-			page1.a(EllipticalLensOperation.Apply(((ImGearDIB)page1.DIB), center, strength, radiusX, radiusY, interpolate, color, 0, -1, (IImGearRectangle)rect));
+			page1.InternalDIB = EllipticalLensOperation.Apply(((ImGearDIB)page1.DIB), center, strength, radiusX, radiusY, interpolate, color, 0, -1, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -1285,11 +1286,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 			
-			page1.a(RippleOperation.Apply(((ImGearDIB)page1.DIB), center, amplitude, frequency, phase, attenuation, interpolate, color, 0, -1, (IImGearRectangle)rect));
+			page1.InternalDIB = RippleOperation.Apply(((ImGearDIB)page1.DIB), center, amplitude, frequency, phase, attenuation, interpolate, color, 0, -1, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -1327,11 +1328,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-			page1.a(DirectionalWaveOperation.Apply(((ImGearDIB)page1.DIB), angle, amplitude, frequency, phase, attenuation, interpolate, color, 0, -1, (IImGearRectangle)rect));
+			page1.InternalDIB = DirectionalWaveOperation.Apply(((ImGearDIB)page1.DIB), angle, amplitude, frequency, phase, attenuation, interpolate, color, 0, -1, (IImGearRectangle)rect);
 			
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 		
@@ -1347,7 +1348,7 @@ namespace ImageGear.Processing
 			// The public overload always processes every supported channel of the page's colour
 			// space.
 			ImGearEffects.CheckPage(page);
-            ImGearEffects.EdgeDetection(page, method, new ImGearChannelRange(page.DIB.ColorSpace, ImGearChannelGroups.GROUP_ALL_SUPPORTED));
+            ImGearEffects.EdgeDetection(page, method, new ImGearChannelRange(0, page.DIB.ChannelCount));
 		}
 
 		/// <summary>
@@ -1361,7 +1362,7 @@ namespace ImageGear.Processing
 		    {
 		        // An unsupported format raises ERR_NOT_SUPPORTED here, where most effects raise
 		        // ERR_INVALID_FORMAT.
-		        ImGearException.ThrowError(ImGearErrorCodes.ERR_NOT_SUPPORTED);
+		        ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET);
 		    }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1383,11 +1384,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 			
-			page1.a(EdgeMapEffect.a(((ImGearDIB)page1.DIB), method, channels.Start, channels.Count, (IImGearRectangle)rect));
+			page1.InternalDIB = Convolution.ApplyEdgeDetection(((ImGearDIB)page1.DIB), method, channels.Start, channels.Count, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 		
@@ -1401,7 +1402,7 @@ namespace ImageGear.Processing
 			ImGearEffects.CheckPage(page);
             // This overload covers every supported channel. The three-argument overload lets the
             // caller choose the channels.
-            ImGearEffects.EdgeMap(page, method, new ImGearChannelRange(page.DIB.ColorSpace, ImGearChannelGroups.GROUP_ALL_SUPPORTED));
+            ImGearEffects.EdgeMap(page, method, new ImGearChannelRange(0, page.DIB.ChannelCount));
 		}
 
 		/// <summary>
@@ -1409,7 +1410,7 @@ namespace ImageGear.Processing
         /// </summary>
         /// <param name="page">Source image page.</param>
         /// <param name="method">Parameter specifies what method will be used to detect edges.</param>
-        /// <exception cref="ImGearException">If specified method or pixel format of page cannot be processed by ImGearEffects.EdgeMap, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If specified method or pixel format of page cannot be processed by ImGearEffects.EdgeMap, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         /// <param name="channels">Bands that need to be processed.</param>
 		static public void EdgeMap(ImGearRasterPage page, ImGearEdgeMapMethods method, ImGearChannelRange channels)
@@ -1417,7 +1418,7 @@ namespace ImageGear.Processing
 			ImGearEffects.CheckPage(page);
 		    if (!ImGearEffects.Verifier.CanApplyEdgeMap(page))
 		    {
-		        ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+		        ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 		    }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1439,11 +1440,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-			page1.a(EdgeMapEffect.a(((ImGearDIB)page1.DIB), method, channels.Start, channels.Count, (IImGearRectangle)rect));
+			page1.InternalDIB = EdgeMapFilter.ComputeEdgeMap(((ImGearDIB)page1.DIB), method, channels.Start, channels.Count, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 		
@@ -1456,13 +1457,13 @@ namespace ImageGear.Processing
         /// <param name="point2">Parameter specifies source points.</param>
         /// <param name="point3">Parameter specifies source points.</param>
         /// <param name="color">To specifies the filling color that will be used to fill the edges.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Perspective, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Perspective, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void Perspective(ImGearRasterPage page, ImGearPoint point0, ImGearPoint point1, ImGearPoint point2, ImGearPoint point3, ImGearPixel color)
 		{
             if (!ImGearEffects.Verifier.CanApplyPerspective(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1486,11 +1487,11 @@ namespace ImageGear.Processing
 		    
 			// The four points are passed as given. They are not shifted into the duplicate's
 			// coordinates for a mask ROI.
-			page1.a(QuadrilateralWarpOperation.Apply(((ImGearDIB)page1.DIB), point0, point1, point2, point3, color, 0, -1, (IImGearRectangle)rect));
+			page1.InternalDIB = QuadrilateralWarpOperation.Apply(((ImGearDIB)page1.DIB), point0, point1, point2, point3, color, 0, -1, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 		
@@ -1503,18 +1504,18 @@ namespace ImageGear.Processing
         /// <param name="angle">Parameter specifies angle of "sunlight" on the antialias sprite.</param>
         /// <param name="insideColor">Parameter specifies inside drop shadow color.</param>
         /// <param name="outsideColor">Parameter specifies outside drop shadow color.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.DropShadow, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.DropShadow, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void DropShadow(ImGearRasterPage page, Int32 width, Int32 distance, Int32 angle, ImGearPixel insideColor, ImGearPixel outsideColor)
 		{
             if (!ImGearEffects.Verifier.CanApplyDropShadow(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 			// A drop shadow pads the whole DIB and ignores any ROI. The padded result replaces the
 			// page's DIB.
-			page.a(ImagePadder.PadImage(((ImGearDIB)page.DIB), width, distance, angle, insideColor, outsideColor));
+			page.InternalDIB = ImagePadder.PadImage(((ImGearDIB)page.DIB), width, distance, angle, insideColor, outsideColor);
 		}
 
 		///<summary>
@@ -1526,13 +1527,13 @@ namespace ImageGear.Processing
         /// <param name="frequency">Parameter specifies number of sine waves.</param>
         /// <param name="phase">Parameter specifies offset of the sine waves.</param>
         /// <param name="attenuation">Parameter specifies the amount of attenuation.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RadialLight, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RadialLight, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void RadialLight(ImGearRasterPage page, ImGearPoint center, float[] amplitude, float frequency, float phase, float attenuation)
 		{
             if (!ImGearEffects.Verifier.CanApplyFunctionalLights(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1556,11 +1557,11 @@ namespace ImageGear.Processing
 		    
 			// The lighting is computed from page.DIB with rect. For a rectangular ROI, rect limits
 			// the area.
-			page.a(LightingEffect.a(((ImGearDIB)page.DIB), center, amplitude, frequency, phase, attenuation, (IImGearRectangle)rect));
+			page.InternalDIB = LightingEffect.a(((ImGearDIB)page.DIB), center, amplitude, frequency, phase, attenuation, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -1573,13 +1574,13 @@ namespace ImageGear.Processing
         /// <param name="frequency">Parameter specifies number of sine waves.</param>
         /// <param name="phase">Parameter specifies offset of the sine waves.</param>
         /// <param name="attenuation">Parameter specifies the amount of attenuation.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.DirectionalLight, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.DirectionalLight, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void DirectionalLight(ImGearRasterPage page, float direction, float[] amplitude, float frequency, float phase, float attenuation)
 		{
             if (!ImGearEffects.Verifier.CanApplyFunctionalLights(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1601,11 +1602,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-			page.a(LightingEffect.a(((ImGearDIB)page.DIB), direction, amplitude, frequency, phase, attenuation, (IImGearRectangle)rect));
+			page.InternalDIB = LightingEffect.a(((ImGearDIB)page.DIB), direction, amplitude, frequency, phase, attenuation, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -1619,13 +1620,13 @@ namespace ImageGear.Processing
         /// <param name="frequency">Parameter specifies number of sine waves.</param>
         /// <param name="phase">Parameter specifies offset of the sine waves.</param>
         /// <param name="attenuation">Parameter specifies the amount of attenuation.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.FreeRadialLight, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.FreeRadialLight, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void FreeRadialLight(ImGearRasterPage page, ImGearPoint center, float[] points, float[] amplitude, float frequency, float phase, float attenuation)
 		{
             if (!ImGearEffects.Verifier.CanApplyFunctionalLights(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1647,11 +1648,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-			page.a(LightingEffect.a(((ImGearDIB)page.DIB), center, points, amplitude, frequency, phase, attenuation, (IImGearRectangle)rect));
+			page.InternalDIB = LightingEffect.a(((ImGearDIB)page.DIB), center, points, amplitude, frequency, phase, attenuation, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -1665,13 +1666,13 @@ namespace ImageGear.Processing
         /// <param name="frequency">Parameter specifies number of sine waves.</param>
         /// <param name="phase">Parameter specifies offset of the sine waves.</param>
         /// <param name="attenuation">Parameter specifies the amount of attenuation.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.FreeDirectionalLight, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.FreeDirectionalLight, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void FreeDirectionalLight(ImGearRasterPage page, float direction, float[] points, float[] amplitude, float frequency, float phase, float attenuation)
 		{
             if (!ImGearEffects.Verifier.CanApplyFunctionalLights(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1693,11 +1694,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-			page.a(LightingEffect.a(((ImGearDIB)page.DIB), direction, points, amplitude, frequency, phase, attenuation, (IImGearRectangle)rect));
+			page.InternalDIB = LightingEffect.a(((ImGearDIB)page.DIB), direction, points, amplitude, frequency, phase, attenuation, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -1708,13 +1709,13 @@ namespace ImageGear.Processing
         /// <param name="horizontalDiffusion">Parameter specifies horizontal diffusion.</param>
         /// <param name="verticalDiffusion">Parameter specifies vertical diffusion.</param>
         /// <param name="smoothness">Parameter specifies smoothness.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Spatter, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Spatter, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void Spatter(ImGearRasterPage page, Int32 horizontalDiffusion, Int32 verticalDiffusion, Int32 smoothness)
 		{
             if (!ImGearEffects.Verifier.CanApplySpatter(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1736,11 +1737,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 			
-			page.a(RandomDisplacementEffect.Apply(((ImGearDIB)page.DIB), horizontalDiffusion, verticalDiffusion, smoothness, (IImGearRectangle)rect));
+			page.InternalDIB = RandomDisplacementEffect.Apply(((ImGearDIB)page.DIB), horizontalDiffusion, verticalDiffusion, smoothness, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -1749,13 +1750,13 @@ namespace ImageGear.Processing
 		///</summary>
         /// <param name="page">Source image page.</param>
         /// <param name="displacement">Parameter specifies the displacement for the copy.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Fragment, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Fragment, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void Fragment(ImGearRasterPage page, Int32 displacement)
 		{
             if (!ImGearEffects.Verifier.CanApplyFragment(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1777,11 +1778,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-			page.a(RowKernelFilter.ApplyRowFilter(((ImGearDIB)page.DIB), displacement, (IImGearRectangle)rect));
+			page.InternalDIB = RowKernelFilter.ApplyRowFilter(((ImGearDIB)page.DIB), displacement, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 		
@@ -1790,13 +1791,13 @@ namespace ImageGear.Processing
 		///</summary>
         /// <param name="page">Source image page.</param>
         /// <param name="brushSize">Parameter specifies size of the brush.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Oilify, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Oilify, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void Oilify(ImGearRasterPage page, Int32 brushSize)
 		{
             if (!ImGearEffects.Verifier.CanApplyOilify(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             Int32[] depth = null;
@@ -1804,8 +1805,8 @@ namespace ImageGear.Processing
             {
                 // Bitmap-type colour spaces are left at their depth. Other types deeper than 8
                 // bits are reduced to 8 per channel for the median filter.
-                var type = page.DIB.ColorSpace.Value & ImGearColorSpaceIDs.TYPE_MASK;
-                if (type != ImGearColorSpaceIDs.TYPE_BITMAP)
+                var type = page.DIB.ColorSpace.Value & ImGearColorSpaceIDs.ColorMask;
+                if (type != ImGearColorSpaceIDs.Indexed)
                 {
                     var nDepth = new Int32[page.DIB.ChannelDepths.Length];
                     for (int i = 0; i < nDepth.Length; i++)
@@ -1837,11 +1838,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 			
-			page.a(MedianFilter.Apply(((ImGearDIB)page.DIB), brushSize, (IImGearRectangle)rect));
+			page.InternalDIB = MedianFilter.Apply(((ImGearDIB)page.DIB), brushSize, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 
             // The depth is restored after any merge, so the page leaves this method at its
@@ -1860,17 +1861,17 @@ namespace ImageGear.Processing
         /// <param name="pointType">Parameter specifies shape of each point.</param>
         /// <param name="smoothness">Parameter specifies smoothness.</param>
         /// <param name="color">Parameter specifies color of each point.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Pointillist, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Pointillist, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void Pointillist(ImGearRasterPage page, Int32 pointSize, ImGearBrushType pointType, Int32 smoothness, ImGearPixel color)
 		{
             if (!ImGearEffects.Verifier.CanApplyPointillist(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             // A paletted page passing neither palette check gets smoothness 0.
-            if (page.DIB.Palette != null && !PaletteChecks.a(page.DIB.Palette) && !PaletteChecks.b(page.DIB.Palette))
+            if (page.DIB.Palette != null && !PaletteHelper.IsLinearGrayRamp(page.DIB.Palette) && !PaletteHelper.IsLinearGrayRampReversed(page.DIB.Palette))
             {
                 smoothness = 0;
             }
@@ -1890,11 +1891,11 @@ namespace ImageGear.Processing
 		    
             // The brush effect receives no rectangle. With a rectangular ROI the whole page is
             // processed.
-            page.a(BrushEffect2.Apply(((ImGearDIB)page.DIB), pointSize, pointType, smoothness, color));
+            page.InternalDIB = BrushEffect2.Apply(((ImGearDIB)page.DIB), pointSize, pointType, smoothness, color);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
 		}
 
@@ -1907,13 +1908,13 @@ namespace ImageGear.Processing
 		/// <param name="primaryBrightness">Parameter specifies the primary brightness of the lens. </param>
 		/// <param name="secondaryBrightness">Parameter specifies the secondary brightness of the lens.</param>
 		/// <param name="flareType">Parameter specifies the type of the flare.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.LensFlare, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.LensFlare, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
 		static public void LensFlare(ImGearRasterPage page, ImGearPoint flareCenter, Double primaryBrightness, Double secondaryBrightness, ImGearLensFlareType flareType)
         {
             if (!ImGearEffects.Verifier.CanApplyLensFlare(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -1946,11 +1947,11 @@ namespace ImageGear.Processing
             LensSettings params2;
 		    // Each flare type maps to one preset. Any type not listed, including unknown values,
 		    // uses the warm lens.
-		    if (flareType == ImGearLensFlareType.LFT_FLARE_50MM_LENS)
+		    if (flareType == ImGearLensFlareType.Zoom50_300)
             {
                 params2 = LensFlareRenderer.DefaultLens;
             }
-            else if (flareType == ImGearLensFlareType.LFT_FLARE_35MM_PRIME_LENS)
+            else if (flareType == ImGearLensFlareType.Prime35mm)
             {
                 params2 = LensFlareRenderer.InvertedLens;
             }
@@ -1966,11 +1967,11 @@ namespace ImageGear.Processing
 			params2.Amount = primaryBrightness;
 			params2.Factor = secondaryBrightness;
 			
-			page.a(LensFlareRenderer.Apply(((ImGearDIB)page.DIB), flareCenter, params2, (IImGearRectangle)rect));
+			page.InternalDIB = LensFlareRenderer.Apply(((ImGearDIB)page.DIB), flareCenter, params2, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
         }
 
@@ -1983,23 +1984,23 @@ namespace ImageGear.Processing
         /// <param name="interpolate">Image interpolation mode.</param>
         /// <param name="vertical">Parameter specifies direction of shearing.</param>
         /// <param name="color">To specifies the filling color that will be used to fill the edges.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Shear, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Shear, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         static public void Shear(ImGearRasterPage page, Double[] curvePoints, ImGearShearFillStyle fillStyle, bool interpolate, bool vertical, ImGearPixel color)
         {
             if (!ImGearEffects.Verifier.CanApplyShear(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             // A paletted page that fails both palette checks is sheared without interpolation.
-            if (page.DIB.Palette != null && !PaletteChecks.a(page.DIB.Palette) && !PaletteChecks.b(page.DIB.Palette))
+            if (page.DIB.Palette != null && !PaletteHelper.IsLinearGrayRamp(page.DIB.Palette) && !PaletteHelper.IsLinearGrayRampReversed(page.DIB.Palette))
             {
                 interpolate = false;
             }
 
             // The shear runs on the whole DIB and ignores any ROI.
-            page.a(ImageShearer.Shear(((ImGearDIB)page.DIB), curvePoints, fillStyle, interpolate, vertical, color));
+            page.InternalDIB = ImageShearer.Shear(((ImGearDIB)page.DIB), curvePoints, fillStyle, interpolate, vertical, color);
         }
 
         ///<summary>
@@ -2012,13 +2013,13 @@ namespace ImageGear.Processing
         /// <param name="lineContrast">Parameter specifies the level of line contrast.</param>
         /// <param name="lineDensity">Parameter specifies the level of line density.</param>
         /// <param name="backgroundColor">Parameter specifies the color of the background.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Aging, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Aging, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         static public void Aging(ImGearRasterPage page, Double saturation, Double deviation, Double imageContrast, Double lineContrast, Int32 lineDensity, Double[] backgroundColor)
         {
             if (!ImGearEffects.Verifier.CanApplyAging(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -2040,11 +2041,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-            page.a(NoiseEffect.Apply(((ImGearDIB)page.DIB), saturation, deviation, imageContrast, lineContrast, lineDensity, backgroundColor, (IImGearRectangle)rect));
+            page.InternalDIB = NoiseEffect.Apply(((ImGearDIB)page.DIB), saturation, deviation, imageContrast, lineContrast, lineDensity, backgroundColor, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
         }
 
@@ -2058,13 +2059,13 @@ namespace ImageGear.Processing
         /// <param name="pattern">Parameter specifies the type of the ripple.</param>
         /// <param name="smoothness">Parameter specifies the smoothness.</param>
         /// <param name="invert">Parameter specifies reversal of ripple.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Ripple, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Ripple, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         static public void Ripple(ImGearRasterPage page, float depth, Int32 periodX, Int32 periodY, ImGearRipplePattern pattern, float smoothness, bool invert)
         {
             if (!ImGearEffects.Verifier.CanApplyRipple(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -2086,11 +2087,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-            page.a(RippleFactory.Apply(((ImGearDIB)page.DIB), depth, periodX, periodY, pattern, smoothness, invert, (IImGearRectangle)rect));
+            page.InternalDIB = RippleFactory.Apply(((ImGearDIB)page.DIB), depth, periodX, periodY, pattern, smoothness, invert, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
         }
 
@@ -2105,18 +2106,18 @@ namespace ImageGear.Processing
         /// <param name="offsetY">Parameter that defines the ripple effect offset in the vertical direction.</param>
         /// <param name="smoothness">Parameter that defines the smoothness.</param>
         /// <param name="invert">Parameter that defines reversal of ripple.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RippleTexture, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RippleTexture, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         static public void RippleTexture(ImGearRasterPage page, ImGearRasterPage texture, float depth, float scale, Int32 offsetX, Int32 offsetY, float smoothness, bool invert)
         {
             if (!ImGearEffects.Verifier.CanApplyRipple(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
             // A missing texture, or one held as a RunLengthDib, is rejected as an invalid format.
             if ((texture == null) || (texture.DIB is RunLengthDib))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -2137,11 +2138,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-            page.a(TextureDisplacement.Create(((ImGearDIB)page.DIB), ((ImGearDIB)texture.DIB), depth, scale, offsetX, offsetY, smoothness, invert, (IImGearRectangle)rect));
+            page.InternalDIB = TextureDisplacement.Create(((ImGearDIB)page.DIB), ((ImGearDIB)texture.DIB), depth, scale, offsetX, offsetY, smoothness, invert, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
         }
 
@@ -2159,19 +2160,19 @@ namespace ImageGear.Processing
         /// <param name="phaseY">Parameter that defines the ripple effect offset in the vertical direction.</param>
         /// <param name="smoothness">Parameter that defines the smoothness.</param>
         /// <param name="angle">The angle.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RippleFreeHand, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.RippleFreeHand, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         static public void RippleFreeHand(ImGearRasterPage page, float depth, float[] distributionX, float[] distributionY, Int32 periodX, Int32 phaseX, Int32 periodY, Int32 phaseY, float smoothness, float angle)
         {
             if (!ImGearEffects.Verifier.CanApplyRipple(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
             // Both distribution arrays must hold at least one value. Otherwise ERR_GENERIC is
             // raised.
             if ((distributionX == null) || (distributionX.Length < 1) || (distributionY == null) || (distributionY.Length < 1))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_GENERIC);
+                ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE);
             }
 
 		    ImGearRectangle rect = ImGearRectangle.s_Empty;
@@ -2193,11 +2194,11 @@ namespace ImageGear.Processing
 		        }
 		    }
 		    
-            page.a(WaveDisplacement.CreateWave(((ImGearDIB)page.DIB), depth, distributionX, distributionY, periodX, phaseX, periodY, phaseY, smoothness, angle, (IImGearRectangle)rect));
+            page.InternalDIB = WaveDisplacement.CreateWave(((ImGearDIB)page.DIB), depth, distributionX, distributionY, periodX, phaseX, periodY, phaseY, smoothness, angle, (IImGearRectangle)rect);
 
 			if (page1 != page)
 			{
-				page.a(page1);
+				page.CopyMaskedPixels(page1);
 			}
         }
 		
@@ -2212,7 +2213,7 @@ namespace ImageGear.Processing
         {
             if (!ImGearEffects.Verifier.CanApplyGlowingEdges(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             TemporaryPageConverter ss = new TemporaryPageConverter(page, "RGB8");
@@ -2228,13 +2229,13 @@ namespace ImageGear.Processing
         /// <param name="page">Source image page.</param>
         /// <param name="texture">Parameter specifies the texture of the image.</param>
         /// <param name="scaling">Parameter specifies scaling factor.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Sketch, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.Sketch, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         static public void Sketch(ImGearRasterPage page, ImGearRasterPage texture, Double scaling)
         {
             if (!ImGearEffects.Verifier.CanApplySketch(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             // The texture is cloned, so the resizing and conversion below never touch the caller's
@@ -2285,13 +2286,13 @@ namespace ImageGear.Processing
         /// <param name="midtoneStart">Parameter specifies start midtone position.</param>
         /// <param name="midtoneEnd">Parameter specifies end midtone position.</param>
         ///<param name="radius">Determines filling edge's radius.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.HighDensityRangeEffect, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.HighDensityRangeEffect, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         static public void HighDensityRangeEffect(ImGearRasterPage page, Double shadowStart, Double shadowEnd, Double shadowThreshold, Double highlightStart, Double highlightEnd, Double highlightThreshold, Double midtoneStart, Double midtoneEnd, Double radius)
         {
             if (!ImGearEffects.Verifier.CanApplyHighDensityRangeEffect(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             TemporaryPageConverter ss = new TemporaryPageConverter(page, "RGB8");
@@ -2306,14 +2307,14 @@ namespace ImageGear.Processing
         /// </summary>
         /// <param name="page">Source image page.</param>
         /// <param name="preset">Monochrome film preset.</param>
-        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.MonochromeFilm, the exception with ImGearErrorCodes.ERR_INVALID_FORMAT
+        /// <exception cref="ImGearException">If pixel format of page cannot be processed by ImGearEffects.MonochromeFilm, the exception with ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB
         /// error code will be generated.</exception>
         /// <exception cref="ImGearException">If double array containing film profiles is incorrect, the exception with ImGearErrorCodes.ERR_INVALID_DATA error code will be generated.</exception>
         static public void MonochromeFilm(ImGearRasterPage page, ImGearMonochromeFilmPreset preset)
         {
             if (!ImGearEffects.Verifier.CanApplyMonochromeFilm(page))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ERR_INVALID_FORMAT);
+                ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
             }
 
             // The page is converted under the "MonochromeFilm" profile and restored after the

@@ -24,7 +24,7 @@ namespace ImageGear.Processing
             // Only a page that got past the null check reaches the license call, so a null page
             // never touches licensing. Anything that call does on a missing license happens before
             // the emptiness test.
-            ImGearLicense.a(ImGearLicenseFeature.ImGearLicAdvancedProcessing, "Advanced Processing component");
+            ImGearLicense.RequireFeature(ImGearLicenseFeature.PROCESSING_ADV, "Advanced Processing component");
             return !page.DIB.IsEmpty();
         }
 
@@ -424,7 +424,7 @@ namespace ImageGear.Processing
 			}
 			// A page with no palette passes, and so does a page whose palette is gray. Any other
 			// palette is refused.
-			return page.DIB.Palette == null || PaletteChecks.IsGrayPalette(page.DIB.Palette);
+			return page.DIB.Palette == null || PaletteHelper.IsLinearGrayRamp(page.DIB.Palette);
         }
 
 
@@ -465,7 +465,7 @@ namespace ImageGear.Processing
 			}
 			// Paletted pages pass only when the palette is gray or binary. A page with no palette
 			// always passes this step.
-			if (page.DIB.Palette != null && !PaletteChecks.IsGrayPalette(page.DIB.Palette) && !PaletteChecks.IsBinaryPalette(page.DIB.Palette))
+			if (page.DIB.Palette != null && !PaletteHelper.IsLinearGrayRamp(page.DIB.Palette) && !PaletteHelper.IsLinearGrayRampReversed(page.DIB.Palette))
 			{
 				return false;
 			}	    
@@ -499,7 +499,7 @@ namespace ImageGear.Processing
 			}
 			// The palette restriction applies only when interpolating. Without interpolation, any
 			// palette is accepted.
-			if (interpolate && dib.Palette != null && !PaletteChecks.IsGrayPalette(page.DIB.Palette) && !PaletteChecks.IsBinaryPalette(page.DIB.Palette))
+			if (interpolate && dib.Palette != null && !PaletteHelper.IsLinearGrayRamp(page.DIB.Palette) && !PaletteHelper.IsLinearGrayRampReversed(page.DIB.Palette))
 			{
 				return false;
 			}	    
@@ -575,7 +575,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB.Palette != null && !PaletteChecks.IsGrayPalette(page.DIB.Palette) && !PaletteChecks.IsBinaryPalette(page.DIB.Palette))
+			if (page.DIB.Palette != null && !PaletteHelper.IsLinearGrayRamp(page.DIB.Palette) && !PaletteHelper.IsLinearGrayRampReversed(page.DIB.Palette))
 			{
 				return false;
 			}
@@ -596,9 +596,9 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			// The final decision on the DIB is left to EdgeDetectionSupport once the DIB is known
+			// The final decision on the DIB is left to ImageFilters.IsEightBitGrayscale once the DIB is known
 			// to be a ArrayDIB.
-			return EdgeDetectionSupport.IsSupported(page.DIB);
+			return ColorConversion.ImageFilters.IsEightBitGrayscale(page.DIB);
         }        
 
 
@@ -632,7 +632,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB.Palette != null && !PaletteChecks.IsGrayPalette(page.DIB.Palette) && !PaletteChecks.IsBinaryPalette(page.DIB.Palette))
+			if (page.DIB.Palette != null && !PaletteHelper.IsLinearGrayRamp(page.DIB.Palette) && !PaletteHelper.IsLinearGrayRampReversed(page.DIB.Palette))
 			{
 				return false;
 			}
@@ -661,7 +661,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB.Palette != null && !PaletteChecks.IsGrayPalette(page.DIB.Palette) && !PaletteChecks.IsBinaryPalette(page.DIB.Palette))
+			if (page.DIB.Palette != null && !PaletteHelper.IsLinearGrayRamp(page.DIB.Palette) && !PaletteHelper.IsLinearGrayRampReversed(page.DIB.Palette))
 			{
 				return false;
 			}	    
@@ -684,7 +684,7 @@ namespace ImageGear.Processing
 			}
 			// A page is refused only when all four conditions hold: a palette that is neither gray
 			// nor binary, and more than 16 bits per channel. Either condition alone still passes.
-			if (page.DIB.Palette != null && !PaletteChecks.IsGrayPalette(page.DIB.Palette) && !PaletteChecks.IsBinaryPalette(page.DIB.Palette) && page.DIB.BitsPerChannel > 16)
+			if (page.DIB.Palette != null && !PaletteHelper.IsLinearGrayRamp(page.DIB.Palette) && !PaletteHelper.IsLinearGrayRampReversed(page.DIB.Palette) && page.DIB.BitsPerChannel > 16)
 			{
 				return false;
 			}
@@ -757,7 +757,7 @@ namespace ImageGear.Processing
 			{
 				return false;
 			}
-			if (page.DIB.Palette != null && !PaletteChecks.IsGrayPalette(page.DIB.Palette) && !PaletteChecks.IsBinaryPalette(page.DIB.Palette))
+			if (page.DIB.Palette != null && !PaletteHelper.IsLinearGrayRamp(page.DIB.Palette) && !PaletteHelper.IsLinearGrayRampReversed(page.DIB.Palette))
 			{
 				return false;
 			}

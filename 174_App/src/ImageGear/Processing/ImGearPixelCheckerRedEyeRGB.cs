@@ -32,7 +32,7 @@ namespace ImageGear.Processing
 			switch (pixel.BitsPerChannel)
 			{
 				case 8:
-					byte[] colorValues = (byte[])pixel.ValuesUnsafe;
+					byte[] colorValues = (byte[])pixel.Channels;
 					// Channel 0 is taken as red. With threshold 0.5 and G+B of 120, red must be at
 					// least 60 to match; in 8-bit any red below 0x40 is always rejected.
 					if (colorValues[0] < 0x40 || colorValues[0] < (int)((colorValues[1] + colorValues[2]) * m_threshold))
@@ -41,7 +41,7 @@ namespace ImageGear.Processing
 					}
 					break;
 				case 16:
-					short[] colorValues16 = (short[])pixel.ValuesUnsafe;
+					short[] colorValues16 = (short[])pixel.Channels;
 					// The 16-bit and 32-bit branches have no absolute red floor, only the ratio
 					// test.
 					if (colorValues16[0] < (int)((colorValues16[1] + colorValues16[2]) * m_threshold))
@@ -50,7 +50,7 @@ namespace ImageGear.Processing
 					}
 					break;
 				case 32:
-					int[] colorValues32 = (int[])pixel.ValuesUnsafe;
+					int[] colorValues32 = (int[])pixel.Channels;
 					if (colorValues32[0] < (int)((colorValues32[1] + colorValues32[2]) * m_threshold))
 					{
 						return true;

@@ -46,14 +46,14 @@ namespace ImageGear.Processing
 			int counter;
 			// Channel count comes from the checked pixel, so it must not exceed the reference
 			// pixel's channel count, or minValues will be indexed out of range.
-			int channelCount = ((Array)pixel.ValuesUnsafe).Length;
+			int channelCount = ((Array)pixel.Channels).Length;
 
 			// Only 8, 16 and 32 bits per channel are compared; any other depth always reports the
 			// pixel as within tolerance.
 			switch (pixel.BitsPerChannel)
 			{
 				case 8:
-					byte[] colorValues8 = (byte[])pixel.ValuesUnsafe;
+					byte[] colorValues8 = (byte[])pixel.Channels;
 					for (counter = 0; counter < channelCount; ++counter)
 					{
 						if ((colorValues8[counter] < minValues[counter]) || (colorValues8[counter] > maxValues[counter]))
@@ -67,7 +67,7 @@ namespace ImageGear.Processing
 				case 16:
 					// 16-bit values are read as signed shorts, so samples above 32767 compare as
 					// negative.
-					short[] colorValues16 = (short[])pixel.ValuesUnsafe;
+					short[] colorValues16 = (short[])pixel.Channels;
 					for (counter = 0; counter < channelCount; ++counter)
 					{
 						if ((colorValues16[counter] < minValues[counter]) || (colorValues16[counter] > maxValues[counter]))
@@ -77,7 +77,7 @@ namespace ImageGear.Processing
 					}
 					break;
 				case 32:
-					int[] colorValues32 = (int[])pixel.ValuesUnsafe;
+					int[] colorValues32 = (int[])pixel.Channels;
 					for (counter = 0; counter < channelCount; ++counter)
 					{
 						if ((colorValues32[counter] < minValues[counter]) || (colorValues32[counter] > maxValues[counter]))

@@ -145,14 +145,14 @@ namespace ImageGear.Processing
 		{
             // Checks depth of the spot color. Throws ImGearException, if it's not correct.
 			if (spotColor.ChannelCount != 3 || spotColor.BitsPerChannel != 8)
-				ImGearException.ThrowError(ImGearErrorCodes.EC_INVALID_DEPTH);			
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);			
 			
 			channelWeights = new double[3];
 			// Each weight is the channel value over 256 for 8-bit channels, so 255 gives about
 			// 0.996 and 128 gives 0.5.
-			channelWeights[0] = (((byte[])spotColor.a)[0] * 1f) / (1 << spotColor.BitsPerChannel);
-			channelWeights[1] = (((byte[])spotColor.a)[1] * 1f) / (1 << spotColor.BitsPerChannel);
-			channelWeights[2] = (((byte[])spotColor.a)[2] * 1f) / (1 << spotColor.BitsPerChannel);
+			channelWeights[0] = (((byte[])spotColor.Channels)[0] * 1f) / (1 << spotColor.BitsPerChannel);
+			channelWeights[1] = (((byte[])spotColor.Channels)[1] * 1f) / (1 << spotColor.BitsPerChannel);
+			channelWeights[2] = (((byte[])spotColor.Channels)[2] * 1f) / (1 << spotColor.BitsPerChannel);
 		}
 
 		/// <summary>

@@ -209,7 +209,7 @@ namespace ImageGear.Processing.ImageClean
 			// cannot fail once this passes.
 			if (!Verifier.CanApplyCheckForNoise(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage rasterPage = (ImGearRasterPage)page;
 			// Always true after the verifier check; if it were false, zero would be returned as
@@ -239,7 +239,7 @@ namespace ImageGear.Processing.ImageClean
 			// Throws for null, non-raster or non-bitonal pages before the cast.
 			if (!Verifier.CanApplyCleanBorders(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
 			if (imGearRasterPage.DIB is RunLengthDib)
@@ -268,7 +268,7 @@ namespace ImageGear.Processing.ImageClean
 			// Same page check as the other entry points; the cast that follows relies on it.
 			if (!Verifier.CanApplyInvertWhiteText(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
 			if (imGearRasterPage.DIB is RunLengthDib)
@@ -315,7 +315,7 @@ namespace ImageGear.Processing.ImageClean
 			// shorter one.
 			if (!Verifier.CanApplyInvertWhiteText(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage rasterPage = (ImGearRasterPage)page;
 			if (rasterPage.DIB is RunLengthDib)
@@ -349,7 +349,7 @@ namespace ImageGear.Processing.ImageClean
 			// Only bitonal raster pages are accepted for orientation.
 			if (!Verifier.CanApplyAutoOrient(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
 			if (imGearRasterPage.DIB is RunLengthDib)
@@ -377,7 +377,7 @@ namespace ImageGear.Processing.ImageClean
 			// throws rather than being ignored.
 			if (!Verifier.CanApplyInvertBlackImage(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
 			if (imGearRasterPage.DIB is RunLengthDib)
@@ -404,7 +404,7 @@ namespace ImageGear.Processing.ImageClean
 			// Cropping is only attempted on a bitonal raster page.
 			if (!Verifier.CanApplyAutoCrop(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
 			if (imGearRasterPage.DIB is RunLengthDib)
@@ -430,7 +430,7 @@ namespace ImageGear.Processing.ImageClean
 			// here.
 			if (!Verifier.CanApplyRemovePunchHoles(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
 			if (imGearRasterPage.DIB is RunLengthDib)
@@ -455,7 +455,7 @@ namespace ImageGear.Processing.ImageClean
 			// Throws on an unsupported page; the options are not checked here.
 			if (!Verifier.CanApplyRemoveDotLines(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
 			if (imGearRasterPage.DIB is RunLengthDib)
@@ -480,7 +480,7 @@ namespace ImageGear.Processing.ImageClean
 			// Throws on an unsupported page; the options are not checked here.
 			if (!Verifier.CanApplyRemoveLines(page))
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_CLEAN_IMAGE_BAD_PAGE);
+				ImGearException.ThrowError(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB);
 			}
 			ImGearRasterPage imGearRasterPage = (ImGearRasterPage)page;
 			if (imGearRasterPage.DIB is RunLengthDib)
