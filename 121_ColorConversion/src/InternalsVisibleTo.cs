@@ -6,3 +6,7 @@ using System.Runtime.CompilerServices;
 // The TWAIN module (parts 189/182) and its helpers read pages through the core's streams and fax decoder.
 [assembly: InternalsVisibleTo("ImageGear.TWAIN")]
 [assembly: InternalsVisibleTo("ImageGear.TWAIN.Util")]
+// The JPEG 2000 factory (254), the advanced format add-ons (215) and the vector formats (213).
+[assembly: InternalsVisibleTo("ImageGear.Formats.JPEG2K")]
+[assembly: InternalsVisibleTo("ImageGear.Formats.Advanced")]
+[assembly: InternalsVisibleTo("ImageGear.Vector")]

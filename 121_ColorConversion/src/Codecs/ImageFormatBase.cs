@@ -30,6 +30,19 @@ namespace Codecs
         public abstract void WriteDocument(ImGearDocument doc, EndianStream stream, int startPageFile, ImGearCompressions compression, ImGearSavingModes mode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions);
 
         public abstract FormatOptions GetOptions();
+
+        /// <summary>
+        /// The first set-up steps that the format constructors of the decompiled format parts
+        /// call under these short names; no body of them is in the repository, so they do
+        /// nothing here and each format's own information and options stay with the format.
+        /// </summary>
+        protected void p()
+        {
+        }
+
+        protected void r()
+        {
+        }
         public abstract bool CanWrite(ImGearPage page, ImGearCompressions compression, ImGearSaveOptions saveOptions);
 
         public bool IsDetected(EndianStream stream, ImGearLoadOptions options, ref IGDetectData DetectData)

@@ -31,6 +31,11 @@ namespace CadInterop
     [System.Security.Permissions.PermissionSetAttribute(System.Security.Permissions.SecurityAction.Assert, Name="FullTrust")]
     internal abstract class DwgFormatBase : ImageFormatBase
     {
+        public override FormatOptions GetOptions()
+        {
+            return new global::CadInterop.MetafileOptions();
+        }
+
         internal DwgFormatBase()
         {
             r();
@@ -61,7 +66,7 @@ namespace CadInterop
         }
         public override ImGearRasterPage ReadThumbnail(SeekableStream IOStream, int PageNum, IGFormatCommands options, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.UnsupportedImageType);
+            ImGearException.ThrowError(ImGearErrorCodes.THUMBNAIL_NOT_PRESENT);
             return null;
         }
         [System.Security.Permissions.PermissionSetAttribute(System.Security.Permissions.SecurityAction.Assert, Name="FullTrust")]
@@ -102,7 +107,7 @@ namespace CadInterop
         }
         public override void WriteDocument(ImGearDocument Doc, SeekableStream IOStream, int StartPageFile, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.UnsupportedImageType);
+            ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT);
         }
         private ImGearPage ReadPageInternal(SeekableStream IOStream, int PageNum, IGFormatCommands Options, FormatOptions FrmtOptions)
         {
@@ -142,7 +147,7 @@ namespace CadInterop
                 int LastError = 0;
                 byte[] errsource = new byte[1024];
                 global::CadInterop.NativeCad.CAD_get_error(global::CadInterop.NativeCad.CAD_get_error_count() - 1, ref LastError, errsource, errsource.Length);
-                ImGearException.ThrowError(ImGearErrorCodes.VectorCommonErrorCode, global::App.VectorInterop.NativeHelper.BytesToString(errsource));
+                ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, global::App.VectorInterop.NativeHelper.BytesToString(errsource));
             }
             // A zero drawing handle returns null instead of throwing. ReadDocumentInternal skips
             // null pages.
@@ -151,7 +156,7 @@ namespace CadInterop
                 int[] bits;
                 // Monochrome gets three channel entries and every other space gets one. The loop
                 // then sets each channel to 8 bits.
-                if (DIBParams.ColorSpaceID == (int)(ImGearColorSpaceIDs.Monochrome))
+                if (DIBParams.ColorSpaceID == (int)(ImGearColorSpaceIDs.RGB))
                 {
                     bits = new int[] { 8, 8, 8 };
                 }
@@ -167,11 +172,11 @@ namespace CadInterop
                 vPage = new ImGearVectPage(DIBParams.Width, DIBParams.Height, new ImGearColorSpace((ImGearColorSpaceIDs)(DIBParams.ColorSpaceID)), bits);
                 // The page keeps the native drawing handle. WritePageInternal passes it back to
                 // ConvertVectorData when saving.
-                vPage.vectorData.hx = DIBParams.DrawingHandle;
+                vPage.vectorData.NativeHandle = DIBParams.DrawingHandle;
                 // Only black-and-white copies the native palette: entry i comes from bytes 4i to
                 // 4i+3 in red, green, blue, reserved order. For example, entry 2 reads bytes 8 to
                 // 11.
-                if (DIBParams.ColorSpaceID == (int)(ImGearColorSpaceIDs.BlackAndWhite))
+                if (DIBParams.ColorSpaceID == (int)(ImGearColorSpaceIDs.Indexed))
                 {
                     vPage.DIB.Palette = new ImGearRGBQuad[256];
                     for (i = 0, Count = 0; i < 256; i++)
@@ -218,7 +223,7 @@ namespace CadInterop
             if (Page is ImGearVectPage)
             {
                 ImGearVectPage vPage = (ImGearVectPage)Page;
-                IntPtr pvDrawing = vPage.VectorData.hx;
+                IntPtr pvDrawing = vPage.VectorData.NativeHandle;
                 // A vector page without a drawing handle writes nothing and returns without error.
                 if (pvDrawing != IntPtr.Zero)
                 {
@@ -240,7 +245,7 @@ namespace CadInterop
             else
             {
                 // Only vector pages can be saved in these formats.
-                ImGearException.ThrowError(ImGearErrorCodes.SavingOfRasterImageNotSupported, "Raster image can't be saved as DWG/DXF file");
+                ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT, "Raster image can't be saved as DWG/DXF file");
             }
         }
 
@@ -281,7 +286,7 @@ namespace CadInterop
             byte[] buf = new byte[256];
             IOStream.Read(buf, 0, 256);
             bool TempResult = !(global::CadInterop.NativeCad.DWG_detect(IntPtr.Zero, buf, 256) == 0);
-            IOStream.Seek(0, IGSeekOrigin.Begin);
+            IOStream.Seek(0, IGSeekOrigin.BEGIN);
             return TempResult;
         }
         internal override int ConvertVectorData(IntPtr hDrawing, ref IntPtr pPageList, ref int pPageCount, string errsource)
@@ -320,7 +325,7 @@ namespace CadInterop
             byte[] buf = new byte[256];
             IOStream.Read(buf, 0, 256);
             bool TempResult = !(global::CadInterop.NativeCad.DXF_detect(IntPtr.Zero, buf, 256) == 0);
-            IOStream.Seek(0, IGSeekOrigin.Begin);
+            IOStream.Seek(0, IGSeekOrigin.BEGIN);
             return TempResult;
         }
         internal override int ConvertVectorData(IntPtr hDrawing, ref IntPtr pPageList, ref int pPageCount, string errsource)

@@ -20,6 +20,9 @@ namespace CadVectorFormats
 {
     internal class CadReadOptions : FormatOptions
     {
+        // The width that the HPGL reader draws the page to.
+        internal int a;
+
 
         public CadReadOptions()
         {
@@ -32,6 +35,11 @@ namespace CadVectorFormats
     /// </summary>
     internal class CadFormat : ImageFormatBase
     {
+        public override FormatOptions GetOptions()
+        {
+            return new global::CadVectorFormats.CadReadOptions();
+        }
+
         internal CadFormat()
         {
             r();
@@ -55,7 +63,7 @@ namespace CadVectorFormats
         }
         public override ImGearRasterPage ReadThumbnail(SeekableStream IOStream, int PageNum, IGFormatCommands options, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.UnsupportedImageType);
+            ImGearException.ThrowError(ImGearErrorCodes.THUMBNAIL_NOT_PRESENT);
             return null;
         }
         [System.Security.Permissions.PermissionSetAttribute(System.Security.Permissions.SecurityAction.Assert, Name="FullTrust")]
@@ -69,11 +77,11 @@ namespace CadVectorFormats
         }
         public override void WriteStdPage(ImGearPage Page, SeekableStream IOStream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.UnsupportedImageType);
+            ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT);
         }
         public override void WriteDocument(ImGearDocument Doc, SeekableStream IOStream, int StartPageFile, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.UnsupportedImageType);
+            ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT);
         }
         private ImGearDocument ReadDocumentInternal(SeekableStream IOStream, int StartPageNumber, int PageCount, IGFormatCommands Options, FormatOptions FrmtOptions)
         {
@@ -131,9 +139,9 @@ namespace CadVectorFormats
                     {
                         throw ex;
                     }
-                    ImGearException.ThrowError(ImGearErrorCodes.VectorCommonErrorCode, "Can't read page");
+                    ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Can't read page");
                 }
-                if (vReader.ColorSpace == ImGearColorSpaceIDs.Monochrome)
+                if (vReader.ColorSpace == ImGearColorSpaceIDs.RGB)
                 {
                     bits = new int[] { 8, 8, 8 };
                 }
@@ -146,8 +154,8 @@ namespace CadVectorFormats
                     bits[i] = 8;
                 }
                 vPage = new ImGearVectPage(vReader.PageWidth, vReader.RasterWidth, new ImGearColorSpace(vReader.ColorSpace), bits);
-                ((ImGearVectPage)vPage).vectorData.hx = h;
-                if (vReader.ColorSpace == ImGearColorSpaceIDs.BlackAndWhite)
+                ((ImGearVectPage)vPage).vectorData.NativeHandle = h;
+                if (vReader.ColorSpace == ImGearColorSpaceIDs.Indexed)
                 {
                     // The palette is copied at the reader's own length, not a fixed 256 entries.
                     vPage.DIB.Palette = new ImGearRGBQuad[vReader.Palette.Length];

@@ -258,7 +258,7 @@ namespace Cgm
             int offs = (int)stream.Position;
             // Skips two bytes for the partition length word. It is back-patched once the
             // partition's size is known, so the stream must be seekable.
-            stream.Seek(2L, IGSeekOrigin.Current);
+            stream.Seek(2L, IGSeekOrigin.CURRENT);
 
             blob = this.WriteInteger(stream, base.IndexPrecision, order);
             blob += this.WriteInteger(stream, base.IndexPrecision, length);
@@ -278,13 +278,13 @@ namespace Cgm
                     // even.
                     i = relOffset = relOffset | 0x8000;
                     i += i % 2;
-                    stream.Seek(offs, IGSeekOrigin.Begin);
+                    stream.Seek(offs, IGSeekOrigin.BEGIN);
                     this.WriteWord(stream, (ushort)i);
-                    stream.Seek(rowoffset, IGSeekOrigin.Begin);
+                    stream.Seek(rowoffset, IGSeekOrigin.BEGIN);
                     this.WritePadding(stream, blob);
                     blob = 0;
                     offs = (int)stream.Position;
-                    stream.Seek(2L, IGSeekOrigin.Current);
+                    stream.Seek(2L, IGSeekOrigin.CURRENT);
                 }
 
                 NativeVectorMethods.VertexcontGetVertexValue(vertices, n, ref vertex);
@@ -309,13 +309,13 @@ namespace Cgm
                     // start new fragment
                     i = relOffset = relOffset | 0x8000;
                     i += i % 2;
-                    stream.Seek(offs, IGSeekOrigin.Begin);
+                    stream.Seek(offs, IGSeekOrigin.BEGIN);
                     this.WriteWord(stream, (ushort)i);
-                    stream.Seek(rowoffset, IGSeekOrigin.Begin);
+                    stream.Seek(rowoffset, IGSeekOrigin.BEGIN);
                     this.WritePadding(stream, blob);
                     blob = 0;
                     offs = (int)stream.Position;
-                    stream.Seek(2L, IGSeekOrigin.Current);
+                    stream.Seek(2L, IGSeekOrigin.CURRENT);
                 }
 
                 NativeVectorMethods.DblcontGetValue(knots, n, ref knot);
@@ -330,13 +330,13 @@ namespace Cgm
             {
                 i = relOffset | 0x8000;
                 i += i % 2;
-                stream.Seek(offs, IGSeekOrigin.Begin);
+                stream.Seek(offs, IGSeekOrigin.BEGIN);
                 this.WriteWord(stream, (ushort)i);
-                stream.Seek(rowoffset, IGSeekOrigin.Begin);
+                stream.Seek(rowoffset, IGSeekOrigin.BEGIN);
                 this.WritePadding(stream, blob);
                 blob = 0;
                 offs = (int)stream.Position;
-                stream.Seek(2L, IGSeekOrigin.Current);
+                stream.Seek(2L, IGSeekOrigin.CURRENT);
             }
 
             float startParam;
@@ -379,13 +379,13 @@ namespace Cgm
                         // start new fragment
                         i = relOffset = relOffset | 0x8000;
                         i += i % 2;
-                        stream.Seek(offs, IGSeekOrigin.Begin);
+                        stream.Seek(offs, IGSeekOrigin.BEGIN);
                         this.WriteWord(stream, (ushort)i);
-                        stream.Seek(rowoffset, IGSeekOrigin.Begin);
+                        stream.Seek(rowoffset, IGSeekOrigin.BEGIN);
                         this.WritePadding(stream, blob);
                         blob = 0;
                         offs = (int)stream.Position;
-                        stream.Seek(2L, IGSeekOrigin.Current);
+                        stream.Seek(2L, IGSeekOrigin.CURRENT);
                     }
                     NativeVectorMethods.VertexcontGetAttribEx1(vertices, n, ref vdata, ref weight);
                     // Vertices without a weight attribute get weight 1.0, so the weight list
@@ -407,9 +407,9 @@ namespace Cgm
             relOffset = rowoffset - offs - 2;
             i = relOffset;
             i += i % 2;
-            stream.Seek(offs, IGSeekOrigin.Begin);
+            stream.Seek(offs, IGSeekOrigin.BEGIN);
             this.WriteWord(stream, (ushort)i);
-            stream.Seek(rowoffset, IGSeekOrigin.Begin);
+            stream.Seek(rowoffset, IGSeekOrigin.BEGIN);
             this.WritePadding(stream, blob);
         }
         /// <summary>
@@ -1082,12 +1082,12 @@ namespace Cgm
         {
             if ((count & 1) != 0)
             {
-                stream.c((byte)0);
+                stream.WriteByteValue((byte)0);
             }
         }
         private int WriteByte(SeekableStream stream, byte value)
         {
-            stream.c(value);
+            stream.WriteByteValue(value);
             return 1;
         }
         /// <summary>
@@ -1102,8 +1102,8 @@ namespace Cgm
             temp.ch1 = (byte)lvalue;
             temp.w = hvalue;
 
-            stream.c(temp.ch1);
-            stream.c(temp.ch0);
+            stream.WriteByteValue(temp.ch1);
+            stream.WriteByteValue(temp.ch0);
 
             return 2;
         }
@@ -1120,10 +1120,10 @@ namespace Cgm
             temp.ch3 = (byte)lvalue;
             temp.dw = hvalue;
 
-            stream.c(temp.ch3);
-            stream.c(temp.ch2);
-            stream.c(temp.ch1);
-            stream.c(temp.ch0);
+            stream.WriteByteValue(temp.ch3);
+            stream.WriteByteValue(temp.ch2);
+            stream.WriteByteValue(temp.ch1);
+            stream.WriteByteValue(temp.ch0);
 
             return 4;
         }
@@ -1230,7 +1230,7 @@ namespace Cgm
             this.WriteWord(stream, (ushort)len);
             res += this.WriteByte(stream, (byte)i);
 
-            stream.d(s);
+            stream.WriteBytes(s);
             res += i;
             return res;
         }
@@ -1636,9 +1636,9 @@ namespace Cgm
             {
                 int i = size = size | 0x8000;
                 i += i % 2;
-                stream.Seek(offs, IGSeekOrigin.Begin);
+                stream.Seek(offs, IGSeekOrigin.BEGIN);
                 this.WriteWord(stream, (ushort)i);
-                stream.Seek(offset, IGSeekOrigin.Begin);
+                stream.Seek(offset, IGSeekOrigin.BEGIN);
                 // `rel` holds the bytes written into the partition. Its parity decides whether a
                 // pad byte keeps the next length word on an even offset.
                 this.WritePadding(stream, rel);
@@ -1646,7 +1646,7 @@ namespace Cgm
                 // offs and rel are passed by reference so the caller continues writing into the
                 // new partition.
                 offs = (int)stream.Position;
-                stream.Seek(2L, IGSeekOrigin.Current);
+                stream.Seek(2L, IGSeekOrigin.CURRENT);
             }
         }
 
@@ -2014,7 +2014,7 @@ namespace Cgm
             this.WriteHeader(stream, type, 31);
             int offs = (int)stream.Position;
             int rel = 0;
-            stream.Seek(2L, IGSeekOrigin.Current);
+            stream.Seek(2L, IGSeekOrigin.CURRENT);
             int i;
             for (i = 0; i < count; i += 3)
             {
@@ -2506,7 +2506,7 @@ namespace Cgm
             this.WriteLineAttributes(stream, elem, ref e_style.Handles);
             this.WriteHeader(stream, (ushort)0x4340, 31);
             int pointer = (int)stream.Position;
-            stream.Seek(2L, IGSeekOrigin.Current);
+            stream.Seek(2L, IGSeekOrigin.CURRENT);
             blob = this.WriteInteger(stream, base.VdcRealPrecision, count);
             for (int i = 0; i < length; i++)
             {
@@ -2545,7 +2545,7 @@ namespace Cgm
                 this.WriteHeader(stream, (ushort)0x4020, 31);
                 blob = 0;
                 pointer = (int)stream.Position;
-                stream.Seek(2L, IGSeekOrigin.Current);
+                stream.Seek(2L, IGSeekOrigin.CURRENT);
 
                 for (j = 0; j < countN; j++)
                 {
@@ -2567,7 +2567,7 @@ namespace Cgm
                 this.WriteHeader(stream, (ushort)0x4020, 31);
                 blob = 0;
                 pointer = (int)stream.Position;
-                stream.Seek(2L, IGSeekOrigin.Current);
+                stream.Seek(2L, IGSeekOrigin.CURRENT);
                 for (j = 0; j < countM; j++)
                 {
                     this.FlushFragment(stream, n, ref pointer, ref blob);
@@ -2804,7 +2804,7 @@ namespace Cgm
             this.WriteHeader(stream, (ushort)0x4100, 31);
 
             int offs = (int)stream.Position;
-            stream.Seek(2L, IGSeekOrigin.Current);
+            stream.Seek(2L, IGSeekOrigin.CURRENT);
 
             int n = GetColorByteCount() * 2;
 
@@ -2873,7 +2873,7 @@ namespace Cgm
                 this.WriteHeader(stream, (ushort)0x4020, 31);
                 pointer = 0;
                 offset = (int)stream.Position;
-                stream.Seek(2L, IGSeekOrigin.Current);
+                stream.Seek(2L, IGSeekOrigin.CURRENT);
                 for (int i = 0; i < countv; i++)
                 {
                     this.FlushFragment(stream, n, ref offset, ref pointer);
@@ -2893,7 +2893,7 @@ namespace Cgm
                 this.WriteHeader(stream, (ushort)0x4020, 31);
                 pointer = 0;
                 offset = (int)stream.Position;
-                stream.Seek(2L, IGSeekOrigin.Current);
+                stream.Seek(2L, IGSeekOrigin.CURRENT);
                 for (int i = 0; i < countu; i++)
                 {
                     this.FlushFragment(stream, n, ref offset, ref pointer);
@@ -2960,7 +2960,7 @@ namespace Cgm
                     this.WriteHeader(stream, type, 31);
                     pointer = 0;
                     int nOffsets = (int)stream.Position;
-                    stream.Seek(2L, IGSeekOrigin.Current);
+                    stream.Seek(2L, IGSeekOrigin.CURRENT);
 
                     int j;
                     for (j = 0; j < index; j++)
@@ -3052,7 +3052,7 @@ namespace Cgm
             this.WriteHeader(stream, type, 31);
             blob = 0;
             int offs = (int)stream.Position;
-            stream.Seek(2L, IGSeekOrigin.Current);
+            stream.Seek(2L, IGSeekOrigin.CURRENT);
 
             for (int i = 0; i < 4; i++)
             {

@@ -22,7 +22,7 @@ namespace Cgm
             this.Width = nWidth;
 
             this.InitialWidth = nWidth;
-            this.ColorSpace = ImGearColorSpaceIDs.imRGB;
+            this.ColorSpace = ImGearColorSpaceIDs.RGB;
             // There are 96 printable ASCII characters, codes 32 through 127 inclusive; for example
             // s[0] is a space and s[95] is code 127.
             char[] s = new char[96];

@@ -14,6 +14,11 @@ namespace Cgm
 {
     internal class CgmFormat : ImageFormatBase
     {
+        public override FormatOptions GetOptions()
+        {
+            return new CgmOptions();
+        }
+
         internal CgmFormat()
         {
             p();
@@ -42,7 +47,7 @@ namespace Cgm
 
         public override ImGearRasterPage ReadThumbnail(SeekableStream ios, int PageNum, IGFormatCommands options, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorGeneral);
+            ImGearException.ThrowError(ImGearErrorCodes.THUMBNAIL_NOT_PRESENT);
             return null;
         }
 
@@ -65,7 +70,7 @@ namespace Cgm
 
         public override void WriteDocument(ImGearDocument Doc, SeekableStream ios, int StartPageFile, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorGeneral);
+            ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT);
         }
 
         private ImGearPage ReadPageInternal(SeekableStream stream, int pageNumber, IGFormatCommands options, FormatOptions formatOptions)
@@ -90,10 +95,10 @@ namespace Cgm
                     {
                         throw ex;
                     }
-                    ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, "Can't read page");
+                    ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Can't read page");
                 };
                 int[] bitDepths = null;
-                if (reader.ColorSpace == ImGearColorSpaceIDs.ImGearColorSpaceTrueMono)
+                if (reader.ColorSpace == ImGearColorSpaceIDs.RGB)
                     bitDepths = new int[3];
                 else
                     bitDepths = new int[1];
@@ -103,8 +108,8 @@ namespace Cgm
                     bitDepths[depthIndex++] = 8;
                 };
                 vectorPage = new ImGearVectPage(reader.Width, reader.InitialWidth, new ImGearColorSpace(reader.ColorSpace), bitDepths);
-                vectorPage.vectorData.hx = vectorHandle;
-                if (reader.ColorSpace == ImGearColorSpaceIDs.ImGearColorSpacePalette)
+                vectorPage.vectorData.NativeHandle = vectorHandle;
+                if (reader.ColorSpace == ImGearColorSpaceIDs.Indexed)
                 {
                     (vectorPage).DIB.Palette = new ImGearRGBQuad[256];
                     Array.Copy(reader.Palette, (vectorPage).DIB.Palette, reader.Palette.Length);
@@ -126,7 +131,7 @@ namespace Cgm
             {
                 try
                 {
-                    stream.Seek(startPosition, IGSeekOrigin.Begin);
+                    stream.Seek(startPosition, IGSeekOrigin.BEGIN);
                     ImGearPage page = ReadPageInternal(stream, pageIndex, options, formatOptions);
                     if (page == null)
                         continue;
@@ -145,7 +150,7 @@ namespace Cgm
             if (page as ImGearVectPage != null)
             {
                 ImGearVectPage vectorPage = (ImGearVectPage)page;
-                IntPtr vectorHandle = vectorPage.VectorData.hx;
+                IntPtr vectorHandle = vectorPage.VectorData.NativeHandle;
                 if (vectorHandle != IntPtr.Zero)
                 {
                     CgmOptions cgmOptions = (CgmOptions)formatOptions;
@@ -156,7 +161,7 @@ namespace Cgm
             }
             else
             {
-                ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorParameter, "Raster image can't be saved as CGM file");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Raster image can't be saved as CGM file");
             };
         }
 

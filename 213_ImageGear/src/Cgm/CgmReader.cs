@@ -118,7 +118,7 @@ namespace Cgm
                 }
                 else
                 {
-                    stream.Seek((long) length, IGSeekOrigin.Current);
+                    stream.Seek((long) length, IGSeekOrigin.CURRENT);
                     header.ch1 = stream.ReadByte();
                     header.ch0 = stream.ReadByte();
                     if (((header.w & 0xffe0) == 0) || ((header.w & 0xffe0) == 0x1020))
@@ -127,7 +127,7 @@ namespace Cgm
                     }
                 }
             }
-            stream.Seek(position, IGSeekOrigin.Begin);
+            stream.Seek(position, IGSeekOrigin.BEGIN);
             return result;
         }
 
@@ -147,24 +147,24 @@ namespace Cgm
                 length = (ushort) (length + ((ushort) (length % 2)));
                 if (length < 0x1f)
                 {
-                    stream.Seek((long) (dataStart + length), IGSeekOrigin.Begin);
+                    stream.Seek((long) (dataStart + length), IGSeekOrigin.BEGIN);
                 }
                 else
                 {
                     ushort partHeader;
                     uint total = 0;
-                    stream.Seek((long) dataStart, IGSeekOrigin.Begin);
+                    stream.Seek((long) dataStart, IGSeekOrigin.BEGIN);
                     do
                     {
                         partHeader = (ushort) this.ReadWord(stream);
                         int partLength = partHeader & 0x7fff;
-                        stream.Seek((long) partLength, IGSeekOrigin.Current);
+                        stream.Seek((long) partLength, IGSeekOrigin.CURRENT);
                         total += (uint) partLength;
                     }
                     while ((partHeader & 0x8000) != 0);
                     if ((total & 1) != 0)
                     {
-                        stream.Seek(1L, IGSeekOrigin.Current);
+                        stream.Seek(1L, IGSeekOrigin.CURRENT);
                     }
                 }
                 if (elementId == 0x60)
@@ -172,7 +172,7 @@ namespace Cgm
                     count++;
                 }
             }
-            stream.Seek((long) position, IGSeekOrigin.Begin);
+            stream.Seek((long) position, IGSeekOrigin.BEGIN);
             return count;
         }
 
@@ -238,13 +238,13 @@ namespace Cgm
             int index = 0;
             NativeVectorMethods.DrwngCreateEntity(base.DrawingHandle, ImGearVectEntities.BLOCK, "", ref block);
             NativeVectorMethods.BlockGetEntitycont(block, ref content);
-            bool useBundle = base.CurrentAttributes.marker.bundleindex < base.Bundles.b;
+            bool useBundle = base.CurrentAttributes.marker.bundleindex < base.Bundles.MarkerCount;
             int type = 0;
             if (base.AttributeValues[3] != 0)
             {
                 if (useBundle)
                 {
-                    type = base.Bundles.la[base.CurrentAttributes.marker.bundleindex].type;
+                    type = base.Bundles.Markers[base.CurrentAttributes.marker.bundleindex].type;
                 }
                 else
                 {
@@ -260,7 +260,7 @@ namespace Cgm
             {
                 if (useBundle)
                 {
-                    size = base.Bundles.la[base.CurrentAttributes.marker.bundleindex].size;
+                    size = base.Bundles.Markers[base.CurrentAttributes.marker.bundleindex].size;
                 }
                 else
                 {
@@ -276,7 +276,7 @@ namespace Cgm
             {
                 if (useBundle)
                 {
-                    color = this.ToColorEx(ref base.Bundles.la[base.CurrentAttributes.marker.bundleindex].color);
+                    color = this.ToColorEx(ref base.Bundles.Markers[base.CurrentAttributes.marker.bundleindex].color);
                 }
                 else
                 {
@@ -415,7 +415,7 @@ namespace Cgm
             int remaining = (header & 0x7fff) - offset;
             while (remaining < size)
             {
-                stream.Seek((long) remaining, IGSeekOrigin.Current);
+                stream.Seek((long) remaining, IGSeekOrigin.CURRENT);
                 if ((header & 0x8000) == 0)
                 {
                     return false;
@@ -429,7 +429,7 @@ namespace Cgm
             remaining -= size;
             while (remaining < size)
             {
-                stream.Seek((long) remaining, IGSeekOrigin.Current);
+                stream.Seek((long) remaining, IGSeekOrigin.CURRENT);
                 if ((header & 0x8000) == 0)
                 {
                     return false;
@@ -540,12 +540,12 @@ namespace Cgm
             if (base.CurrentAttributes.polygon.edgevisibility != 0)
             {
                 int type;
-                bool useBundle = base.Bundles.d > base.CurrentAttributes.polygon.edgebundleindex;
+                bool useBundle = base.Bundles.EdgeCount > base.CurrentAttributes.polygon.edgebundleindex;
                 if (base.AttributeValues[15] != 0)
                 {
                     if (useBundle)
                     {
-                        type = base.Bundles.lc[base.CurrentAttributes.polygon.edgebundleindex].type;
+                        type = base.Bundles.Edges[base.CurrentAttributes.polygon.edgebundleindex].type;
                     }
                     else
                     {
@@ -561,7 +561,7 @@ namespace Cgm
                 {
                     if (useBundle)
                     {
-                        color = this.ToColorEx(ref base.Bundles.lc[base.CurrentAttributes.polygon.edgebundleindex].color);
+                        color = this.ToColorEx(ref base.Bundles.Edges[base.CurrentAttributes.polygon.edgebundleindex].color);
                     }
                     else
                     {
@@ -577,7 +577,7 @@ namespace Cgm
                 {
                     if (useBundle)
                     {
-                        width = base.Bundles.lc[base.CurrentAttributes.polygon.edgebundleindex].width;
+                        width = base.Bundles.Edges[base.CurrentAttributes.polygon.edgebundleindex].width;
                     }
                     else
                     {
@@ -596,13 +596,13 @@ namespace Cgm
         private void ApplyFillStyle(IntPtr entity)
         {
             bool filled = false;
-            bool useBundle = base.Bundles.c > base.CurrentAttributes.polygon.fillbundleindex;
+            bool useBundle = base.Bundles.FillCount > base.CurrentAttributes.polygon.fillbundleindex;
             short style;
             if (base.AttributeValues[11] != 0)
             {
                 if (useBundle)
                 {
-                    style = base.Bundles.lb[base.CurrentAttributes.polygon.fillbundleindex].interiorstyle;
+                    style = base.Bundles.Fills[base.CurrentAttributes.polygon.fillbundleindex].interiorstyle;
                 }
                 else
                 {
@@ -618,7 +618,7 @@ namespace Cgm
             {
                 if (useBundle)
                 {
-                    hatchIndex = base.Bundles.lb[base.CurrentAttributes.polygon.fillbundleindex].hatchindex;
+                    hatchIndex = base.Bundles.Fills[base.CurrentAttributes.polygon.fillbundleindex].hatchindex;
                 }
                 else
                 {
@@ -634,7 +634,7 @@ namespace Cgm
             {
                 if (useBundle)
                 {
-                    color = this.ToColorEx(ref base.Bundles.lb[base.CurrentAttributes.polygon.fillbundleindex].color);
+                    color = this.ToColorEx(ref base.Bundles.Fills[base.CurrentAttributes.polygon.fillbundleindex].color);
                 }
                 else
                 {
@@ -996,7 +996,7 @@ namespace Cgm
             {
                 byteCount--;
             }
-            stream.Seek((long) (position + byteCount), IGSeekOrigin.Begin);
+            stream.Seek((long) (position + byteCount), IGSeekOrigin.BEGIN);
             base.ScaleMode = bitOffset;
             return length;
         }
@@ -1217,7 +1217,7 @@ namespace Cgm
                         if (base.HasVdcExtent)
                         {
                             base.HasVdcExtent = false;
-                            stream.Seek(-2L, IGSeekOrigin.Current);
+                            stream.Seek(-2L, IGSeekOrigin.CURRENT);
                             stop = true;
                         }
                         else
@@ -1438,26 +1438,26 @@ namespace Cgm
                     elementLength = (ushort) (elementLength + ((ushort) (elementLength % 2)));
                     if (elementLength < 0x1f)
                     {
-                        stream.Seek((long) (dataStart + elementLength), IGSeekOrigin.Begin);
+                        stream.Seek((long) (dataStart + elementLength), IGSeekOrigin.BEGIN);
                         consumed += elementLength;
                     }
                     else
                     {
                         ushort partHeader;
                         int total = 0;
-                        stream.Seek((long) dataStart, IGSeekOrigin.Begin);
+                        stream.Seek((long) dataStart, IGSeekOrigin.BEGIN);
                         do
                         {
                             partHeader = (ushort) this.ReadWord(stream);
                             int partLength = partHeader & 0x7fff;
-                            stream.Seek((long) partLength, IGSeekOrigin.Current);
+                            stream.Seek((long) partLength, IGSeekOrigin.CURRENT);
                             total += partLength;
                         }
                         while ((partHeader & 0x8000) != 0);
                         consumed += total;
                         if ((total & 1) != 0)
                         {
-                            stream.Seek(1L, IGSeekOrigin.Current);
+                            stream.Seek(1L, IGSeekOrigin.CURRENT);
                             consumed++;
                         }
                     }
@@ -1668,19 +1668,19 @@ namespace Cgm
                 length = (ushort) this.ReadWord(stream);
             }
             int bundleIndex = this.ReadInteger(stream, base.VdcRealPrecision);
-            if (base.Bundles.kz <= bundleIndex)
+            if (base.Bundles.LineCount <= bundleIndex)
             {
                 CgmDecoder.BT_Line[] destinationArray = new CgmDecoder.BT_Line[bundleIndex + 1];
-                if (base.Bundles.a != null)
+                if (base.Bundles.Lines != null)
                 {
-                    Array.Copy(base.Bundles.a, 0, destinationArray, 0, base.Bundles.kz);
+                    Array.Copy(base.Bundles.Lines, 0, destinationArray, 0, base.Bundles.LineCount);
                 }
-                base.Bundles.a = destinationArray;
+                base.Bundles.Lines = destinationArray;
             }
-            base.Bundles.a[bundleIndex].type = this.ReadInteger(stream, base.VdcRealPrecision);
-            base.Bundles.a[bundleIndex].width = this.ReadVdc(stream);
-            this.ReadColor(stream, ref base.Bundles.a[bundleIndex].color);
-            base.Bundles.kz = bundleIndex + 1;
+            base.Bundles.Lines[bundleIndex].type = this.ReadInteger(stream, base.VdcRealPrecision);
+            base.Bundles.Lines[bundleIndex].width = this.ReadVdc(stream);
+            this.ReadColor(stream, ref base.Bundles.Lines[bundleIndex].color);
+            base.Bundles.LineCount = bundleIndex + 1;
         }
 
         private void ReadMarkerRepresentation(SeekableStream stream, int length, IntPtr parent)
@@ -1690,19 +1690,19 @@ namespace Cgm
                 length = (ushort) this.ReadWord(stream);
             }
             int bundleIndex = this.ReadInteger(stream, base.VdcRealPrecision);
-            if (base.Bundles.b <= bundleIndex)
+            if (base.Bundles.MarkerCount <= bundleIndex)
             {
                 CgmDecoder.BT_Marker[] destinationArray = new CgmDecoder.BT_Marker[bundleIndex + 1];
-                if (base.Bundles.la != null)
+                if (base.Bundles.Markers != null)
                 {
-                    Array.Copy(base.Bundles.la, 0, destinationArray, 0, base.Bundles.b);
+                    Array.Copy(base.Bundles.Markers, 0, destinationArray, 0, base.Bundles.MarkerCount);
                 }
-                base.Bundles.la = destinationArray;
+                base.Bundles.Markers = destinationArray;
             }
-            base.Bundles.la[bundleIndex].type = this.ReadInteger(stream, base.VdcRealPrecision);
-            base.Bundles.la[bundleIndex].size = this.ReadVdc(stream);
-            this.ReadColor(stream, ref base.Bundles.la[bundleIndex].color);
-            base.Bundles.b = bundleIndex + 1;
+            base.Bundles.Markers[bundleIndex].type = this.ReadInteger(stream, base.VdcRealPrecision);
+            base.Bundles.Markers[bundleIndex].size = this.ReadVdc(stream);
+            this.ReadColor(stream, ref base.Bundles.Markers[bundleIndex].color);
+            base.Bundles.MarkerCount = bundleIndex + 1;
         }
 
         private void ReadTextRepresentation(SeekableStream stream, int length, IntPtr parent)
@@ -1712,21 +1712,21 @@ namespace Cgm
                 length = (ushort) this.ReadWord(stream);
             }
             int bundleIndex = this.ReadInteger(stream, base.VdcRealPrecision);
-            if (base.Bundles.e <= bundleIndex)
+            if (base.Bundles.TextCount <= bundleIndex)
             {
                 CgmDecoder.BT_Text[] destinationArray = new CgmDecoder.BT_Text[bundleIndex + 1];
-                if (base.Bundles.ld != null)
+                if (base.Bundles.Texts != null)
                 {
-                    Array.Copy(base.Bundles.ld, 0, destinationArray, 0, base.Bundles.e);
+                    Array.Copy(base.Bundles.Texts, 0, destinationArray, 0, base.Bundles.TextCount);
                 }
-                base.Bundles.ld = destinationArray;
+                base.Bundles.Texts = destinationArray;
             }
-            base.Bundles.ld[bundleIndex].fontindex = this.ReadInteger(stream, base.VdcRealPrecision);
-            base.Bundles.ld[bundleIndex].precision = this.ReadWord(stream);
-            base.Bundles.ld[bundleIndex].spacing = this.ReadReal(stream, base.ColorPrecision);
-            base.Bundles.ld[bundleIndex].expansion = this.ReadReal(stream, base.ColorPrecision);
-            this.ReadColor(stream, ref base.Bundles.ld[bundleIndex].color);
-            base.Bundles.e = bundleIndex + 1;
+            base.Bundles.Texts[bundleIndex].fontindex = this.ReadInteger(stream, base.VdcRealPrecision);
+            base.Bundles.Texts[bundleIndex].precision = this.ReadWord(stream);
+            base.Bundles.Texts[bundleIndex].spacing = this.ReadReal(stream, base.ColorPrecision);
+            base.Bundles.Texts[bundleIndex].expansion = this.ReadReal(stream, base.ColorPrecision);
+            this.ReadColor(stream, ref base.Bundles.Texts[bundleIndex].color);
+            base.Bundles.TextCount = bundleIndex + 1;
         }
 
         private void ReadFillRepresentation(SeekableStream stream, int length, IntPtr parent)
@@ -1736,20 +1736,20 @@ namespace Cgm
                 length = (ushort) this.ReadWord(stream);
             }
             int bundleIndex = this.ReadInteger(stream, base.VdcRealPrecision);
-            if (base.Bundles.c <= bundleIndex)
+            if (base.Bundles.FillCount <= bundleIndex)
             {
                 CgmDecoder.BT_Fill[] destinationArray = new CgmDecoder.BT_Fill[bundleIndex + 1];
-                if (base.Bundles.lb != null)
+                if (base.Bundles.Fills != null)
                 {
-                    Array.Copy(base.Bundles.lb, 0, destinationArray, 0, base.Bundles.c);
+                    Array.Copy(base.Bundles.Fills, 0, destinationArray, 0, base.Bundles.FillCount);
                 }
-                base.Bundles.lb = destinationArray;
+                base.Bundles.Fills = destinationArray;
             }
-            base.Bundles.lb[bundleIndex].interiorstyle = this.ReadWord(stream);
-            this.ReadColor(stream, ref base.Bundles.lb[bundleIndex].color);
-            base.Bundles.lb[bundleIndex].hatchindex = this.ReadInteger(stream, base.VdcRealPrecision);
-            base.Bundles.lb[bundleIndex].patternindex = this.ReadInteger(stream, base.VdcRealPrecision);
-            base.Bundles.c = bundleIndex + 1;
+            base.Bundles.Fills[bundleIndex].interiorstyle = this.ReadWord(stream);
+            this.ReadColor(stream, ref base.Bundles.Fills[bundleIndex].color);
+            base.Bundles.Fills[bundleIndex].hatchindex = this.ReadInteger(stream, base.VdcRealPrecision);
+            base.Bundles.Fills[bundleIndex].patternindex = this.ReadInteger(stream, base.VdcRealPrecision);
+            base.Bundles.FillCount = bundleIndex + 1;
         }
 
         private void ReadEdgeRepresentation(SeekableStream stream, int length, IntPtr parent)
@@ -1759,19 +1759,19 @@ namespace Cgm
                 length = (ushort) this.ReadWord(stream);
             }
             int bundleIndex = this.ReadInteger(stream, base.VdcRealPrecision);
-            if (base.Bundles.d <= bundleIndex)
+            if (base.Bundles.EdgeCount <= bundleIndex)
             {
                 CgmDecoder.BT_Edge[] destinationArray = new CgmDecoder.BT_Edge[bundleIndex + 1];
-                if (base.Bundles.lc != null)
+                if (base.Bundles.Edges != null)
                 {
-                    Array.Copy(base.Bundles.lc, 0, destinationArray, 0, base.Bundles.d);
+                    Array.Copy(base.Bundles.Edges, 0, destinationArray, 0, base.Bundles.EdgeCount);
                 }
-                base.Bundles.lc = destinationArray;
+                base.Bundles.Edges = destinationArray;
             }
-            base.Bundles.lc[bundleIndex].type = this.ReadInteger(stream, base.VdcRealPrecision);
-            base.Bundles.lc[bundleIndex].width = this.ReadVdc(stream);
-            this.ReadColor(stream, ref base.Bundles.lc[bundleIndex].color);
-            base.Bundles.d = bundleIndex + 1;
+            base.Bundles.Edges[bundleIndex].type = this.ReadInteger(stream, base.VdcRealPrecision);
+            base.Bundles.Edges[bundleIndex].width = this.ReadVdc(stream);
+            this.ReadColor(stream, ref base.Bundles.Edges[bundleIndex].color);
+            base.Bundles.EdgeCount = bundleIndex + 1;
         }
 
         private void ReadRealPrecision(SeekableStream stream, int length, IntPtr parent)
@@ -1972,7 +1972,7 @@ namespace Cgm
         private bool SeekToPicture(SeekableStream stream, int length, IntPtr parent)
         {
             base.CurrentAttributes = base.DefaultAttributes;
-            stream.Seek(-2L, IGSeekOrigin.Current);
+            stream.Seek(-2L, IGSeekOrigin.CURRENT);
             int picture = 0;
             base.IsPictureOpen = true;
             while (true)
@@ -1987,24 +1987,24 @@ namespace Cgm
                 elementLength = (ushort) (elementLength + ((ushort) (elementLength % 2)));
                 if (elementLength < 0x1f)
                 {
-                    stream.Seek(position + elementLength, IGSeekOrigin.Begin);
+                    stream.Seek(position + elementLength, IGSeekOrigin.BEGIN);
                 }
                 else
                 {
                     ushort partHeader;
                     int total = 0;
-                    stream.Seek(position, IGSeekOrigin.Begin);
+                    stream.Seek(position, IGSeekOrigin.BEGIN);
                     do
                     {
                         partHeader = (ushort) this.ReadWord(stream);
                         int partLength = partHeader & 0x7fff;
-                        stream.Seek((long) partLength, IGSeekOrigin.Current);
+                        stream.Seek((long) partLength, IGSeekOrigin.CURRENT);
                         total += partLength;
                     }
                     while ((partHeader & 0x8000) != 0);
                     if ((total & 1) != 0)
                     {
-                        stream.Seek(1L, IGSeekOrigin.Current);
+                        stream.Seek(1L, IGSeekOrigin.CURRENT);
                     }
                 }
                 if (elementId == 0x60)
@@ -2217,13 +2217,13 @@ namespace Cgm
                 }
                 count++;
             }
-            bool useBundle = base.Bundles.kz > base.CurrentAttributes.line.bundleindex;
+            bool useBundle = base.Bundles.LineCount > base.CurrentAttributes.line.bundleindex;
             int type;
             if (base.AttributeValues[0] != 0)
             {
                 if (useBundle)
                 {
-                    type = base.Bundles.a[base.CurrentAttributes.line.bundleindex].type;
+                    type = base.Bundles.Lines[base.CurrentAttributes.line.bundleindex].type;
                 }
                 else
                 {
@@ -2239,7 +2239,7 @@ namespace Cgm
             {
                 if (useBundle)
                 {
-                    color = this.ToColorEx(ref base.Bundles.a[base.CurrentAttributes.line.bundleindex].color);
+                    color = this.ToColorEx(ref base.Bundles.Lines[base.CurrentAttributes.line.bundleindex].color);
                 }
                 else
                 {
@@ -2255,7 +2255,7 @@ namespace Cgm
             {
                 if (useBundle)
                 {
-                    width = base.Bundles.a[base.CurrentAttributes.line.bundleindex].width;
+                    width = base.Bundles.Lines[base.CurrentAttributes.line.bundleindex].width;
                 }
                 else
                 {
@@ -2518,14 +2518,14 @@ namespace Cgm
                 length = (ushort) this.ReadWord(stream);
             }
             int fontIndex;
-            bool useBundle = base.Bundles.e > base.CurrentAttributes.text.bundleindex;
+            bool useBundle = base.Bundles.TextCount > base.CurrentAttributes.text.bundleindex;
             float expansion;
             float orientation = (float) Math.Atan2((double) base.CurrentAttributes.text.orientYbase, (double) base.CurrentAttributes.text.orientXbase);
             if (base.AttributeValues[6] != 0)
             {
                 if (useBundle)
                 {
-                    fontIndex = base.Bundles.ld[base.CurrentAttributes.text.bundleindex].fontindex - 1;
+                    fontIndex = base.Bundles.Texts[base.CurrentAttributes.text.bundleindex].fontindex - 1;
                 }
                 else if (base.CurrentAttributes.text.bundleindex <= base.TextCount)
                 {
@@ -2545,7 +2545,7 @@ namespace Cgm
             {
                 if (useBundle)
                 {
-                    color = this.ToColorEx(ref base.Bundles.ld[base.CurrentAttributes.text.bundleindex].color);
+                    color = this.ToColorEx(ref base.Bundles.Texts[base.CurrentAttributes.text.bundleindex].color);
                 }
                 else
                 {
@@ -2558,7 +2558,7 @@ namespace Cgm
             }
             if ((base.AttributeValues[8] != 0) && useBundle)
             {
-                expansion = base.Bundles.ld[base.CurrentAttributes.text.bundleindex].expansion;
+                expansion = base.Bundles.Texts[base.CurrentAttributes.text.bundleindex].expansion;
             }
             else
             {
@@ -3046,7 +3046,7 @@ namespace Cgm
                 int remaining = (length & 0x7fff) - offset;
                 if (remaining < 2)
                 {
-                    stream.Seek((long) remaining, IGSeekOrigin.Current);
+                    stream.Seek((long) remaining, IGSeekOrigin.CURRENT);
                     if ((length & 0x8000) == 0)
                     {
                         break;
@@ -3802,7 +3802,7 @@ namespace Cgm
                 {
                     if (offset >= (partLength - runBytes))
                     {
-                        stream.Seek(position + partLength, IGSeekOrigin.Begin);
+                        stream.Seek(position + partLength, IGSeekOrigin.BEGIN);
                         if ((length & 0x8000) == 0)
                         {
                             break;
@@ -3848,7 +3848,7 @@ namespace Cgm
                     offset = (int) (stream.Position - position);
                     if ((offset & 1) != 0)
                     {
-                        stream.Seek(1L, IGSeekOrigin.Current);
+                        stream.Seek(1L, IGSeekOrigin.CURRENT);
                     }
                 }
             }
@@ -4059,7 +4059,7 @@ namespace Cgm
             int segment = base.CurrentSegmentIndex;
             if ((segment & 15) == 0)
             {
-                CgmDecoder.SegmentId[] destinationArray = new CgmDecoder.SegmentId[segment + 0x10];
+                CgmDecoder.CGM_seg_ID[] destinationArray = new CgmDecoder.CGM_seg_ID[segment + 0x10];
                 if (segment != 0)
                 {
                     Array.Copy(base.SegmentIds, 0, destinationArray, 0, segment);
@@ -4078,7 +4078,7 @@ namespace Cgm
             NativeVectorMethods.EntSetID(block, base.SegmentIds[segment].name);
             base.SegmentIds[segment].priority = -1;
             base.CurrentSegmentIndex++;
-            stream.Seek(position + length, IGSeekOrigin.Begin);
+            stream.Seek(position + length, IGSeekOrigin.BEGIN);
             this.ParseElements(stream, block, -1);
             if (base.IsPictureBody && (base.SegmentIds[segment].priority == -1))
             {
@@ -4101,7 +4101,7 @@ namespace Cgm
             buffer[count] = 0;
             if ((count % 2) != 0)
             {
-                stream.Seek(1L, IGSeekOrigin.Current);
+                stream.Seek(1L, IGSeekOrigin.CURRENT);
             }
             int priority = this.ReadInteger(stream, base.VdcRealPrecision);
             for (int i = 0; i < base.CurrentSegmentIndex; i++)
@@ -4140,7 +4140,7 @@ namespace Cgm
             }
             if ((count % 2) != 0)
             {
-                stream.Seek(1L, IGSeekOrigin.Current);
+                stream.Seek(1L, IGSeekOrigin.CURRENT);
             }
             if (index < base.CurrentSegmentIndex)
             {

@@ -82,7 +82,7 @@ namespace Dgn
                           SignaturesEqual(Cell3DSignature, bSignature, 4);
 
             // return original position
-            stream.Seek(nPosition, IGSeekOrigin.Begin);
+            stream.Seek(nPosition, IGSeekOrigin.BEGIN);
 
             return bValid;
         }
@@ -272,9 +272,9 @@ namespace Dgn
                 if (bUpdatePos)
                 {
                     if (npMaxOffs > 0 && nStructEnd + (sElmHdr.words * 2) - (int)(Marshal.SizeOf(typeof(ElementHeader))-4) > npMaxOffs)
-                        ipStream.Seek(npMaxOffs, IGSeekOrigin.Begin);
+                        ipStream.Seek(npMaxOffs, IGSeekOrigin.BEGIN);
                     else    
-                        ipStream.Seek(nStructEnd + (sElmHdr.words * 2) - (int)(Marshal.SizeOf( typeof(ElementHeader))-4), IGSeekOrigin.Begin);
+                        ipStream.Seek(nStructEnd + (sElmHdr.words * 2) - (int)(Marshal.SizeOf( typeof(ElementHeader))-4), IGSeekOrigin.BEGIN);
                 }
 
                 if (npMaxOffs > 0 && npMaxOffs <= ipStream.Position)
@@ -303,7 +303,7 @@ namespace Dgn
 
             long nPosition = ipStream.Position;
 
-            ipStream.Seek(126, IGSeekOrigin.Current);
+            ipStream.Seek(126, IGSeekOrigin.CURRENT);
             ipStream.Read(szname, 0, 16);
             string strBlockName = new String(ToChars(szname));
             if (szname.Length == 0)
@@ -314,7 +314,7 @@ namespace Dgn
             NativeVectorMethods.DrwngCreateEntity(DrawingHandle, ImGearVectEntities.BLOCK, strBlockName, ref hSubLayer);
 
             // update stream position
-            ipStream.Seek(nPosition + (nSkipWrds << 1), IGSeekOrigin.Begin);
+            ipStream.Seek(nPosition + (nSkipWrds << 1), IGSeekOrigin.BEGIN);
         }
 
 
@@ -338,7 +338,7 @@ namespace Dgn
 
             long nPosition = ipStream.Position;
 
-            ipStream.Seek(128, IGSeekOrigin.Current);
+            ipStream.Seek(128, IGSeekOrigin.CURRENT);
             byte[] szname = new byte[17];
             ipStream.Read(szname, 0, 16);
             string strBlockName = new String(ToChars(szname));
@@ -369,7 +369,7 @@ namespace Dgn
 
                 NativeVectorMethods.EntcontAddEntity(pUpdateLayer, hSubLayer);
 
-                ipStream.Seek(nPosition, IGSeekOrigin.Begin);
+                ipStream.Seek(nPosition, IGSeekOrigin.BEGIN);
 
                 ImGearVectorPoint3D vTranslation = new ImGearVectorPoint3D();
                 ImGearVectorPoint3D vScale = new ImGearVectorPoint3D();
@@ -413,7 +413,7 @@ namespace Dgn
 
             NativeVectorMethods.DrwngCreateEntity(DrawingHandle, ImGearVectEntities.POLYLINE, "", ref hElmLayer);
 
-            ushort nVrts = (ushort)ipStream.a();
+            ushort nVrts = (ushort)ipStream.ReadInt16();
 
             NativeVectorMethods.PolylineGetVertexcont(hElmLayer, ref hFirstChild);
 
@@ -1097,7 +1097,7 @@ namespace Dgn
                             return;
                     }
 
-                    ipStream.Seek(nStructEnd + (sElmHdr.words * 2) - (int)(Marshal.SizeOf(typeof(ElementHeader)) - 4), IGSeekOrigin.Begin);
+                    ipStream.Seek(nStructEnd + (sElmHdr.words * 2) - (int)(Marshal.SizeOf(typeof(ElementHeader)) - 4), IGSeekOrigin.BEGIN);
                 }
             }
         }

@@ -14,6 +14,11 @@ namespace Dgn
 {
     internal class VectorFormat : ImageFormatBase
     {
+        public override FormatOptions GetOptions()
+        {
+            return new VectorOptions();
+        }
+
         internal VectorFormat()
         {
             r();
@@ -40,7 +45,7 @@ namespace Dgn
 
         public override ImGearRasterPage ReadThumbnail(SeekableStream IOStream, int PageNum, IGFormatCommands options, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorGeneral);
+            ImGearException.ThrowError(ImGearErrorCodes.THUMBNAIL_NOT_PRESENT);
             return null;
         }
 
@@ -57,13 +62,13 @@ namespace Dgn
 
         public override void WriteStdPage(ImGearPage Page, SeekableStream IOStream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorGeneral);
+            ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT);
             return;
         }
 
         public override void WriteDocument(ImGearDocument Doc, SeekableStream IOStream, int StartPageFile, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorGeneral);
+            ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT);
             return;
         }
 
@@ -105,10 +110,10 @@ namespace Dgn
                     {
                         throw ex;
                     }
-                    ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, "Can't read page");
+                    ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Can't read page");
                 };
                 int[] bitDepths = null;
-                if (importer.ColorSpace == ImGearColorSpaceIDs.ImGearColorSpaceTrueMono)
+                if (importer.ColorSpace == ImGearColorSpaceIDs.RGB)
                     bitDepths = new int[3];
                 else
                     bitDepths = new int[1];
@@ -118,8 +123,8 @@ namespace Dgn
                     bitDepths[depthIndex++] = 8;
                 };
                 vectorPage = new ImGearVectPage(importer.Width, importer.Height, new ImGearColorSpace(importer.ColorSpace), bitDepths);
-                vectorPage.vectorData.hx = vectorHandle;
-                if (importer.ColorSpace == ImGearColorSpaceIDs.ImGearColorSpacePalette)
+                vectorPage.vectorData.NativeHandle = vectorHandle;
+                if (importer.ColorSpace == ImGearColorSpaceIDs.Indexed)
                 {
                     (vectorPage).DIB.Palette = new ImGearRGBQuad[importer.Palette.Length];
                     Array.Copy(importer.Palette, (vectorPage).DIB.Palette, importer.Palette.Length);

@@ -15,9 +15,17 @@ namespace Dwf
 {
     internal class DwfFormat : ImageFormatBase
     {
+        // Serialises the native DWF library's calls and the format's creation (ImGearDWF).
+        internal static object Locker;
+
         static DwfFormat()
         {
-            ih = new object();
+            Locker = new object();
+        }
+
+        public override FormatOptions GetOptions()
+        {
+            return new DefaultFormatOptions();
         }
 
         internal DwfFormat()
@@ -31,7 +39,7 @@ namespace Dwf
         {
             int pageCount = new int();
             object syncRoot;
-            Monitor.Enter(syncRoot = ih);
+            Monitor.Enter(syncRoot = Locker);
             try
             {
                 pageCount = GetPageCountInternal(ios, FrmtOptions);
@@ -48,7 +56,7 @@ namespace Dwf
         {
             bool detected = new bool();
             object syncRoot;
-            Monitor.Enter(syncRoot = ih);
+            Monitor.Enter(syncRoot = Locker);
             try
             {
                 detected = Detect(ios);
@@ -65,7 +73,7 @@ namespace Dwf
         {
             ImGearPage page = null;
             object syncRoot;
-            Monitor.Enter(syncRoot = ih);
+            Monitor.Enter(syncRoot = Locker);
             try
             {
                 page = ReadPageInternal(ios, PageNum, Options, FrmtOptions, null);
@@ -87,7 +95,7 @@ namespace Dwf
         {
             ImGearDocument document = null;
             object syncRoot;
-            Monitor.Enter(syncRoot = ih);
+            Monitor.Enter(syncRoot = Locker);
             try
             {
                 document = ReadDocumentInternal(IOStream, StartPageNumber, PageCount, Options, FrmtOptions);
@@ -108,7 +116,7 @@ namespace Dwf
         public override void WriteStdPage(ImGearPage Page, SeekableStream ios, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
         {
             object syncRoot;
-            Monitor.Enter(syncRoot = ih);
+            Monitor.Enter(syncRoot = Locker);
             try
             {
                 WritePageInternal(Page, ios, PageNum, Compression, SaveMode, SaveOptions, FrmtOptions);
@@ -122,7 +130,7 @@ namespace Dwf
 
         public override void WriteDocument(ImGearDocument Doc, SeekableStream ios, int StartPageFile, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorGeneral);
+            ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT);
             return;
         }
 
@@ -134,7 +142,7 @@ namespace Dwf
                 int errorCode = new int();
                 byte[] message = new byte[1024];
                 DwfNativeMethods.DWFGetError(errorCount - 1, ref errorCode, message, message.Length - 1);
-                ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, NativeHelper.BytesToString(message));
+                ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, NativeHelper.BytesToString(message));
             };
         }
 
@@ -194,8 +202,8 @@ namespace Dwf
                         int height = 0;
                         DwfNativeMethods.DWFReadVectorPage(reader, pageNumber, ref vectorHandle, ref width, ref height);
                         ThrowLastError();
-                        page = new ImGearVectPage(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.ImGearColorSpaceTrueMono), bitDepths);
-                        ((ImGearVectPage)page).vectorData.hx = vectorHandle;
+                        page = new ImGearVectPage(width, height, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), bitDepths);
+                        ((ImGearVectPage)page).vectorData.NativeHandle = vectorHandle;
                     };
                 }
                 catch (Exception ex)
@@ -208,7 +216,7 @@ namespace Dwf
                     {
                         throw ex;
                     }
-                    ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, "Can't read page");
+                    ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Can't read page");
                 };
             }
             finally
@@ -235,10 +243,10 @@ namespace Dwf
                     if (page as ImGearVectPage != null)
                     {
                         ImGearVectPage vectorPage = (ImGearVectPage)page;
-                        vectorHandle = vectorPage.VectorData.hx;
+                        vectorHandle = vectorPage.VectorData.NativeHandle;
                         if (vectorHandle == IntPtr.Zero)
                         {
-                            ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorParameter, "Vector data i s empty");
+                            ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Vector data i s empty");
                         };
                     }
                     else
@@ -246,11 +254,11 @@ namespace Dwf
                         if (page as ImGearRasterPage != null)
                         {
                             MemoryStream rasterStream = new MemoryStream();
-                            ImGearFileFormats.SavePage(page, rasterStream, 0, ImGearSavingModes.ImGearSaveDefault, ImGearSavingFormats.ImGearSavingDWF);
+                            ImGearFileFormats.SavePage(page, rasterStream, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.TIF);
                             rasterData = rasterStream.ToArray();
                             if (rasterData == null || rasterData.Length == 0)
                             {
-                                ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorParameter, "Raster image can't be saved as DWF file");
+                                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Raster image can't be saved as DWF file");
                             };
                             rasterSize = rasterData.Length;
                         };
@@ -261,30 +269,33 @@ namespace Dwf
                     byte[] buffer = null;
                     int offset = 0;
                     int chunkSize = 0;
+                    // The raster format codes of the native writer. The case names are the core's formats; of
+                    // the names the two decompiled copies give (this one and 047's PXD), only PDF for 33 (the
+                    // default) agrees, and the core holds no TIFF-with-JPEG format.
                     switch (dwfOptions.ig)
                     {
-                        case ImGearFormats.ImGearFormatBMP:
+                        case ImGearFormats.BMP:
                             rasterFormat = 2;
                             break;
-                        case ImGearFormats.ImGearFormatGIF:
+                        case ImGearFormats.GIF:
                             rasterFormat = 4;
                             break;
-                        case ImGearFormats.imGearFormatJFIF:
+                        case ImGearFormats.JPG:
                             rasterFormat = 14;
                             break;
-                        case ImGearFormats.ImGearFormatTIFF_FB:
+                        case ImGearFormats.TIF:
                             rasterFormat = 31;
                             break;
-                        case ImGearFormats.ImGearFormatTIFF_JPEG:
+                        case ImGearFormats.PDF:
                             rasterFormat = 33;
                             break;
-                        case ImGearFormats.ImGearFormatPNG:
+                        case ImGearFormats.PNG:
                             rasterFormat = 39;
                             break;
-                        case ImGearFormats.ImGearFormatWBMP:
+                        case ImGearFormats.WBMP:
                             rasterFormat = 21;
                             break;
-                        case ImGearFormats.imGearFormatJPEG2000:
+                        case ImGearFormats.JP2:
                             rasterFormat = 40;
                             break;
                         default:
@@ -314,7 +325,7 @@ namespace Dwf
                     {
                         throw ex;
                     }
-                    ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, "Can't read page");
+                    ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Can't read page");
                 };
             }
             finally
@@ -370,7 +381,7 @@ namespace Dwf
                     {
                         throw ex;
                     }
-                    ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorInternal, "Can't get page count");
+                    ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Can't get page count");
                 };
             }
             finally

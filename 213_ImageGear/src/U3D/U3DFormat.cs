@@ -24,7 +24,7 @@ namespace U3D
 	[PermissionSet(SecurityAction.Assert, Name = "FullTrust")]
 	internal partial class U3DFormat : BaseFmt
 	{
-		private static readonly object lockObject = new object();
+		internal static readonly object lockObject = new object();
 
 		// Texture data collected from the native library
 		private byte[] textureBuffer;
@@ -36,10 +36,15 @@ namespace U3D
 		private U3DNative.ParseTexCallback parseTexHandler;
 		private U3DNative.EncodeTexCallback encodeTexHandler;
 
+		public override IGFormatOptions GetOptions()
+		{
+		    return new U3DOptions();
+		}
+
 		public U3DFormat()
 		{
-			InitializeFormat();
-			InitializeOptions();
+			p();
+			r();
 			setBufSizeHandler = new U3DNative.SetBufSizeCallback(ResetBuffer);
 			addTexDataHandler = new U3DNative.AddTexDataCallback(AddTextureByte);
 			parseTexHandler = new U3DNative.ParseTexCallback(ParseTexture);
@@ -85,7 +90,7 @@ namespace U3D
 			}
 			catch (System.Exception e)
 			{
-				ImGearWarning.ShowWarning(ImGearErrorCodes.IGE_NOT_SUPPORTED_FILE, e.Message);
+				ImGearWarning.Warning(ImGearErrorCodes.CANT_DETECT_FORMAT, e.Message);
 				return false;
 			}
 		}
@@ -94,7 +99,7 @@ namespace U3D
             byte[] header = new byte[256];
             IOStream.Read(header, 0, 256);
             bool isU3D = U3DNative.Detect(IntPtr.Zero, header, 256u) != 0 ? true : false;
-            IOStream.Seek(0, IGSeekOrigin.Begin);
+            IOStream.Seek(0, IGSeekOrigin.BEGIN);
             return isU3D;
         }
         #region Load methods
@@ -145,7 +150,7 @@ namespace U3D
             }
             catch (Exception e)
             {
-                ImGearWarning.ShowWarning(ImGearErrorCodes.IGE_FAILURE, e.Message);
+                ImGearWarning.Warning(ImGearErrorCodes.INTERNAL_FAILURE, e.Message);
                 return null;
             }
         }
@@ -182,7 +187,7 @@ namespace U3D
             }
             catch (Exception e)
             {
-                ImGearWarning.ShowWarning(ImGearErrorCodes.IGE_FAILURE, e.Message);
+                ImGearWarning.Warning(ImGearErrorCodes.INTERNAL_FAILURE, e.Message);
             }
         }
 
@@ -259,7 +264,7 @@ namespace U3D
                 }
             }
             else
-                ImGearException.ThrowError(ImGearErrorCodes.IGE_WRONG_CONTENT, "Raster image can't be saved as U3D file");
+                ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT, "Raster image can't be saved as U3D file");
         }
 
         private ImGearPage _ReadPage(ByteStream IOStream, int PageNum, IGFormatCommands Options, IGFormatOptions FrmtOptions)
@@ -296,7 +301,7 @@ namespace U3D
 
                 // returns the last error of the native library
                 U3DNative.GetError(U3DNative.GetErrorCount() - 1, ref error_code2, message, message.Length);
-                ImGearException.ThrowError(ImGearErrorCodes.IGE_FAILURE, NativeHelper.BytesToString(message));
+                ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, NativeHelper.BytesToString(message));
             }
 
 
@@ -343,6 +348,25 @@ namespace U3D
             textureBuffer[texturePosition++] = value;
         }
 
+        // Decodes the texture image collected from the native library into RGBA pixels, the reverse
+        // of EncodeTexture
+        private uint ParseTexture([MarshalAs(UnmanagedType.LPArray)] ref byte[] decoded)
+        {
+            MemoryStream stream = new MemoryStream(textureBuffer, 0, (int)texturePosition);
+            ImGearRasterPage page = (ImGearRasterPage)ImGearFileFormats.LoadPage(stream, 0);
+            ImageGear.Processing.ImGearRasterProcessing.ConvertColorSpace(page, new ImGearColorSpace(ImGearColorSpaceIDs.RGBA));
+            int width = page.DIB.Width;
+            decoded = new byte[4 * width * page.DIB.Height];
+            int target = 0;
+            for (int row = 0; row < page.DIB.Height; row++)
+            {
+                ImGearArrayRef raster = page.DIB.GetRaster(row);
+                Array.Copy((byte[])raster.Content, raster.Offset, decoded, target, 4 * width);
+                target += 4 * width;
+            }
+            return (uint)decoded.Length;
+        }
+
         // Encodes the collected RGBA texture data into an image file
         private uint EncodeTexture(uint width, uint height, uint format, [MarshalAs(UnmanagedType.LPArray)] ref byte[] encoded)
         {
@@ -352,7 +376,7 @@ namespace U3D
             for (int row = 0; row < height; row++)
             {
                 ImGearArrayRef raster = page.DIB.GetRaster(row);
-                byte[] content = raster.Content;
+                byte[] content = (byte[])raster.Content;
                 int offset = raster.Offset;
                 for (int col = 0; col < 4 * width; col++)
                 {

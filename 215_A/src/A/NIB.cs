@@ -3,10 +3,12 @@ using System.Collections;
 using System.IO;
 using ImageGear.Core;
 using ImageGear.Formats;
+using App.Metadata;
+using Codecs;
 
 namespace A
 {
-	internal class NIB : BAB
+	internal class NIB : RasterFormatBase
 	{
 		public NIB()
 		{
@@ -14,14 +16,14 @@ namespace A
 			this.InitializeOptions();
 		}
 
-		public override RM YO(ImGearRasterPage A, TZ B, ImGearCompressions C, ImGearSaveOptions D, bool E)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage A, FormatOptions B, ImGearCompressions C, ImGearSaveOptions D, bool E)
 		{
 			ArrayList arrayList = new ArrayList();
-			int index = arrayList.Add(new YM(ImGearColorSpaceIDs.I, 1, 0, null));
-			return AN.U(A, arrayList, D, E);
+			int index = arrayList.Add(new PixelFormat(ImGearColorSpaceIDs.I, 1, 0, null));
+			return RasterConversion.PrepareForSave(A, arrayList, D, E);
 		}
 
-		public override ImGearRasterPage MO(YZ A)
+		public override ImGearRasterPage CreatePage(FormatInfoBase A)
 		{
 			NIB.WbmpHeader lib = (NIB.WbmpHeader)A;
 			int[] array = new int[]
@@ -34,17 +36,17 @@ namespace A
 			imageResolution.XNumerator = imageResolution.YNumerator = 3780;
 			imageResolution.XDenominator = imageResolution.YDenominator = 1;
 			imGearRasterPage.DIB.ImageResolution = imageResolution;
-			imGearRasterPage.Metadata.Child = lib.WL;
+			imGearRasterPage.Metadata.Child = lib.Metadata;
 			return imGearRasterPage;
 		}
 
-		private static uint ReadMultiByteInteger(KF A)
+		private static uint ReadMultiByteInteger(EndianStream A)
 		{
 			uint num = 0U;
 			byte b = 0;
 			do
 			{
-				b = A.UB();
+				b = A.ReadByte();
 				num += (uint)(b & 127);
 				if ((b & 128) == 0)
 				{
@@ -52,22 +54,22 @@ namespace A
 				}
 				num <<= 7;
 			}
-			while (A.PB < A.QB);
+			while (A.Position < A.Length);
 			return num;
 		}
 
-		public override bool BO(KF A)
+		public override bool CanBeDetected(EndianStream A)
 		{
 			bool result = false;
-			if (A.QB > 2L)
+			if (A.Length > 2L)
 			{
-				A.FC = UL.START;
-				long num = A.SB(2L, DZ.STREAM_SET_POSITION);
+				A.ByteOrder = IGByteOrder.BIG_ENDIAN;
+				long num = A.Seek(2L, IGSeekOrigin.BEGIN);
 				uint num2 = NIB.ReadMultiByteInteger(A);
 				uint num3 = NIB.ReadMultiByteInteger(A);
 				long num4 = num2 / 8U + ((num2 % 8U > 0U) ? 1U : 0U);
 				long num5 = num4 * num3;
-				long num6 = A.QB - A.PB;
+				long num6 = A.Length - A.Position;
 				if (num5 == num6)
 				{
 					result = true;
@@ -76,28 +78,28 @@ namespace A
 			return result;
 		}
 
-		public override YZ JO(KF A, int B, bool C, TZ D)
+		public override FormatInfoBase DecodeHeader(EndianStream A, int B, bool C, FormatOptions D)
 		{
-			YZ yz = new NIB.WbmpHeader();
+			FormatInfoBase yz = new NIB.WbmpHeader();
 			((NIB.WbmpHeader)yz).Read(A);
 			if (C)
 			{
-				yz.WL = new ImGearMetadataTree(ImGearMetadataFormats.WBMP, 40);
+				yz.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearWBMP, 40);
 			}
 			return yz;
 		}
 
-		public override TZ HO()
+		public override FormatOptions GetOptions()
 		{
 			return null;
 		}
 
-		public override int ON(KF A, TZ B)
+		public override int GetPageCount(EndianStream A, FormatOptions B)
 		{
 			return 1;
 		}
 
-		private void WriteHeader(ImGearRasterPage A, KF B)
+		private void WriteHeader(ImGearRasterPage A, EndianStream B)
 		{
 			if (A.Metadata != null)
 			{
@@ -111,27 +113,27 @@ namespace A
 			lib.Write(B);
 		}
 
-		private void WritePixels(ImGearRasterPage A, KF B, RM C)
+		private void WritePixels(ImGearRasterPage A, EndianStream B, ConversionResult C)
 		{
 			int num = (A.DIB.Width + 31 & -32) >> 3;
 			int num2 = A.DIB.Width / 8 + ((A.DIB.Width % 8 > 0) ? 1 : 0);
 			byte[] array = new byte[num];
 			for (int i = 0; i < A.DIB.Height; i++)
 			{
-				ImGearArrayRef imGearArrayRef = C.K(A.DIB, i, C);
-				TL.S((int[])imGearArrayRef.Content, array, imGearArrayRef.Offset, num);
+				ImGearArrayRef imGearArrayRef = C.RowFetcher(A.DIB, i, C);
+				PixelStorage.UnpackRow((int[])imGearArrayRef.Content, array, imGearArrayRef.Offset, num);
 				byte[] a = array;
-				B.XB(a, 0, num2);
+				B.Write(a, 0, num2);
 			}
 		}
 
-		public override void WO(ImGearRasterPage A, KF B, int C, ImGearCompressions D, ImGearSavingModes E, ImGearSaveOptions F, TZ G)
+		public override void WritePage(ImGearRasterPage A, EndianStream B, int C, ImGearCompressions D, ImGearSavingModes E, ImGearSaveOptions F, FormatOptions G)
 		{
-			using (RM rm = base.YO(A, G, D, F))
+			using (ConversionResult rm = base.GetSavingParams(A, G, D, F))
 			{
 				if (rm == null)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.SEC_BADSCANLINEFUNCTION, QJB.B(109), (int)this.A, (int)D);
+					ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT, QJB.B(109), (int)this.formatId, (int)D);
 				}
 				this.WriteHeader(A, B);
 				this.WritePixels(A, B, rm);
@@ -144,47 +146,47 @@ namespace A
 
 		private void SetFormatInfo()
 		{
-			this.A = ImGearFormats.WBMP;
-			this.B = QJB.B(12914);
-			this.C = QJB.B(12923);
-			this.D = QJB.B(12956);
-			this.F = QJB.B(12969);
+			this.formatId = ImGearFormats.WBMP;
+			this.formatName = QJB.B(12914);
+			this.fullFormatName = QJB.B(12923);
+			this.defaultFileExtension = QJB.B(12956);
+			this.mimeTypeName = QJB.B(12969);
 		}
 
-		public override void LO(ImGearRasterPage A, KF B, YZ C)
+		public override void DecodePixels(ImGearRasterPage A, EndianStream B, FormatInfoBase C)
 		{
 			NIB.WbmpHeader lib = (NIB.WbmpHeader)C;
-			AP ap = (AP)A.DIB;
+			RunLengthDib ap = (RunLengthDib)A.DIB;
 			int num = (int)(lib.Width + 31U & 18446744073709551584UL) >> 3;
 			byte[] array = new byte[num];
 			int num2 = (int)(lib.Width / 8UL + ((lib.Width % 8UL > 0UL) ? 1UL : 0UL));
-			int[] array2 = TL.O(ap.Width);
+			int[] array2 = PixelStorage.CreateRowBuffer(ap.Width);
 			try
 			{
 				for (int i = 0; i < ap.Height; i++)
 				{
-					B.VB(array, 0, num2);
-					TL.R(array, 0, array2, ap.Width);
-					ap.F[i] = TL.P(array2);
+					B.Read(array, 0, num2);
+					PixelStorage.a(array, 0, array2, ap.Width);
+					ap.RowRuns[i] = PixelStorage.PackRow(array2);
 				}
 			}
 			catch (EndOfStreamException)
 			{
-				ImGearWarning.D(ImGearErrorCodes.TAG_INCORRECTOFFSETS, QJB.B(13006));
+				ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, QJB.B(13006));
 			}
 			finally
 			{
-				B.SB(0L, DZ.STREAM_SET_POSITION);
+				B.Seek(0L, IGSeekOrigin.BEGIN);
 			}
 		}
 
-		private class WbmpHeader : YZ
+		private class WbmpHeader : FormatInfoBase
 		{
 			public WbmpHeader()
 			{
 			}
 
-			private void WriteMultiByteInteger(KF A, uint B)
+			private void WriteMultiByteInteger(EndianStream A, uint B)
 			{
 				if (B != 0U)
 				{
@@ -199,45 +201,45 @@ namespace A
 							num4 |= 128;
 						}
 						byte b = (byte)num4;
-						A.XB(b);
+						A.WriteByteValue(b);
 					}
 				}
 			}
 
-			public void Write(KF A)
+			public void Write(EndianStream A)
 			{
-				A.XB(this.TypeField);
-				A.XB(this.FixHeaderField);
+				A.WriteByteValue(this.TypeField);
+				A.WriteByteValue(this.FixHeaderField);
 				this.WriteMultiByteInteger(A, this.Width);
 				this.WriteMultiByteInteger(A, this.Height);
 			}
 
-			public void Read(KF A)
+			public void Read(EndianStream A)
 			{
-				A.FC = UL.START;
-				this.TypeField = A.UB();
-				this.FixHeaderField = A.UB();
+				A.ByteOrder = IGByteOrder.BIG_ENDIAN;
+				this.TypeField = A.ReadByte();
+				this.FixHeaderField = A.ReadByte();
 				this.Width = NIB.ReadMultiByteInteger(A);
 				this.Height = NIB.ReadMultiByteInteger(A);
 				if (this.Width > (uint)(int.MaxValue - 31) || this.Height > (uint)int.MaxValue)
 				{
 					throw new InvalidDataException();
 				}
-				base.YL = new ImGearRGBQuad[2];
-				ImGearRGBQuad[] yl = this.YL;
+				base.Palette = new ImGearRGBQuad[2];
+				ImGearRGBQuad[] yl = this.Palette;
 				int num = 0;
-				ImGearRGBQuad[] yl2 = this.YL;
+				ImGearRGBQuad[] yl2 = this.Palette;
 				int num2 = 0;
-				ImGearRGBQuad[] yl3 = this.YL;
+				ImGearRGBQuad[] yl3 = this.Palette;
 				int num3 = 0;
 				byte red = (byte)num;
 				yl3[num3].Blue = (byte)num;
 				yl2[num2].Green = (yl[num].Red = red);
-				ImGearRGBQuad[] yl4 = this.YL;
+				ImGearRGBQuad[] yl4 = this.Palette;
 				int num4 = 1;
-				ImGearRGBQuad[] yl5 = this.YL;
+				ImGearRGBQuad[] yl5 = this.Palette;
 				int num5 = 1;
-				ImGearRGBQuad[] yl6 = this.YL;
+				ImGearRGBQuad[] yl6 = this.Palette;
 				int num6 = 1;
 				int num7 = 255;
 				byte red2 = (byte)num7;
@@ -245,11 +247,11 @@ namespace A
 				yl5[num5].Green = (yl4[num4].Red = red2);
 			}
 
-			public override ImGearCompressions VL
+			public override ImGearCompressions CommonCompression
 			{
 				get
 				{
-					return ImGearCompressions.UNCOMPRESSED;
+					return ImGearCompressions.NONE;
 				}
 			}
 
@@ -262,7 +264,7 @@ namespace A
 			public uint Height;
 		}
 
-		private class WbmpOptions : TZ
+		private class WbmpOptions : FormatOptions
 		{
 			public WbmpOptions()
 			{

@@ -1,5 +1,6 @@
 using ImageGear.Core;
 using ImageGear.Formats;
+using App.Metadata;
 
 namespace A
 {
@@ -9,7 +10,7 @@ namespace A
 		{
 		}
 
-		public static void N(KF A, byte[] B, int C)
+		public static void N(EndianStream A, byte[] B, int C)
 		{
 			int num = 0;
 			if (B != null)
@@ -18,9 +19,9 @@ namespace A
 			}
 			for (int i = 0; i < num; i++)
 			{
-				A.XB(B[i]);
+				A.WriteByteValue(B[i]);
 			}
-			A.SB((long)(C - num), DZ.STREAM_SEEK_CUR);
+			A.Seek((long)(C - num), IGSeekOrigin.CURRENT);
 		}
 
 		public const int A = 474;

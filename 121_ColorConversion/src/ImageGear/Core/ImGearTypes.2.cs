@@ -638,7 +638,9 @@ namespace ImageGear.Core
         // locked, an item index outside a capability container.
         NULL_POINTER,
         OUTOFMEMORY,
-        INDEX_OUT_OF_RANGE
+        INDEX_OUT_OF_RANGE,
+        // Named by 254 (JPEG 2000): an XMP block that cannot be parsed, raised as a warning.
+        PARSE_XMP_METADATA_CORRUPTED
 
     };
 

@@ -8,6 +8,9 @@ namespace ImageGear.Core
 	{
 		public const int Major = 17;
 		public const int Minor = 0;
+		// The version that the native libraries of this release carry (the JPEG 2000 interop of 034
+		// names 17.0.0.0 for igjpeg2k17nu.dll); the vector, CAD, DWF and U3D loaders ask for it.
+		public const string VersionString = "17.0.0.0";
 
 		private ImGearVersion()
 		{

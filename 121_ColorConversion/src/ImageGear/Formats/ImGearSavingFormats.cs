@@ -10,5 +10,9 @@ namespace ImageGear.Formats
         UNKNOWN = (int)ImGearFormats.UNKNOWN,
         BMP_UNCOMP = (int)ImGearFormats.BMP | ((int)ImGearCompressions.NONE << 16),
         PNG = (int)ImGearFormats.PNG | ((int)ImGearCompressions.DEFLATE << 16),
+        // Named by 213 (U3D textures, DWF rasters).
+        JPG = (int)ImGearFormats.JPG | ((int)ImGearCompressions.JPEG << 16),
+        TIF = (int)ImGearFormats.TIF | ((int)ImGearCompressions.AUTO << 16),
+        TIF_LZW = (int)ImGearFormats.TIF | ((int)ImGearCompressions.LZW << 16),
     }
 }

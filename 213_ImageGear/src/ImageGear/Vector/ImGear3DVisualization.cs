@@ -2,6 +2,8 @@ using System;
 using App.VectorInterop;
 using ImageGear.Core;
 using ImageGear.Processing;
+using App.Metadata;
+using ColorConversion;
 using U3D;
 
 namespace ImageGear.Vector
@@ -52,7 +54,7 @@ namespace ImageGear.Vector
 
             // convert a copy of the slice to grayscale with alpha
             ImGearRasterPage raster = (ImGearRasterPage)rasterPage.Clone();
-            ImGearRasterProcessing.ConvertColorSpace(raster, new ImGearColorSpace(ImGearColorSpaceIDs.IA));
+            ImGearRasterProcessing.ConvertColorSpace(raster, new ImGearColorSpace(ImGearColorSpaceIDs.GyA));
 
 
             // Bit depth is read from the source page. The switch assumes the IA copy keeps that
@@ -166,13 +168,13 @@ namespace ImageGear.Vector
             // One RGBA colour per pixel, row-major. Pixel (j, k) is at k * rasterWidth + j.
             ImGearVectorColor[] color = new ImGearVectorColor[rasterHeight * rasterWidth];
 
-            ImGearArrayRef tempRef = RasterBufferFactory.CreateArrayRef(outputBitsPerChannel, rasterWidth);
-            ColorTransformBase colorTransformation = PixelTransformFactory.Create(raster, new ImGearColorSpace(ImGearColorSpaceIDs.RGBA), outputBitsPerChannel);
+            ImGearArrayRef tempRef = PixelStorage.CreateBuffer(outputBitsPerChannel, rasterWidth);
+            ColorTransform colorTransformation = ColorConversionFactory.CreatePageTransform(raster, new ImGearColorSpace(ImGearColorSpaceIDs.RGBA), outputBitsPerChannel);
 
             for (k = 0; k < rasterHeight; k++)
             {
                 ImGearArrayRef rasteref = raster.DIB.GetRaster(k);
-                ((ColorTransform)colorTransformation).Transform(rasteref, tempRef, rasterWidth);
+                colorTransformation.Transform(rasteref, tempRef, rasterWidth);
 
                 // tempRef is reused for every row, so each row is copied out before the next
                 // transform.
@@ -180,10 +182,10 @@ namespace ImageGear.Vector
 
                 for (j = 0; j < rasterWidth; j++)
                 {
-                    color[k * rasterWidth + j].m_r = (int)bytearr[j * 4];
-                    color[k * rasterWidth + j].m_g = (int)bytearr[j * 4 + 1];
-                    color[k * rasterWidth + j].m_b = (int)bytearr[j * 4 + 2];
-                    color[k * rasterWidth + j].m_a = (int)bytearr[j * 4 + 3];
+                    color[k * rasterWidth + j].m_r = bytearr[j * 4];
+                    color[k * rasterWidth + j].m_g = bytearr[j * 4 + 1];
+                    color[k * rasterWidth + j].m_b = bytearr[j * 4 + 2];
+                    color[k * rasterWidth + j].m_a = bytearr[j * 4 + 3];
                 }
             }
 
@@ -420,7 +422,7 @@ namespace ImageGear.Vector
             // Vector data must be defined!
             if (null == newVectPage.VectorData)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.OUT_OF_MEMORY, "Error when creating vector image");
+                ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Error when creating vector image");
             }
 
             newVectPage.VectorData.Init();
@@ -629,33 +631,33 @@ namespace ImageGear.Vector
             // bit depth are all compared across pages before any native call.
             if (!verifier.IsDocumentPresent(document))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.INVALID_PARAMETER, "igDocument is null");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "igDocument is null");
             }
             if (!verifier.HasMultiplePages(document))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.INVALID_PARAMETER, "Not enough slices for 3D image visualization");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Not enough slices for 3D image visualization");
             }
             if (!verifier.HasUniformDimensions(document))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.INCOMPATIBLE_IMAGES, "All the slices for 3D visualization must have the same dimension");
+                ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "All the slices for 3D visualization must have the same dimension");
             }
             if (!verifier.HasUniformColorSpace(document))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.INCOMPATIBLE_IMAGES, "All the slices for 3D visualization must have the same color space");
+                ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "All the slices for 3D visualization must have the same color space");
             }
             if (!verifier.HasUniformBitDepth(document))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.INCOMPATIBLE_IMAGES, "All the slices for 3D visualization must have the same bit depth");
+                ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "All the slices for 3D visualization must have the same bit depth");
             }
             if (!verifier.IsBitDepthSupported(document))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.UNSUPPORTED_VALUE, "Unsupported bit depth for 3D visualization!");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Unsupported bit depth for 3D visualization!");
             }
 
             // LowExcluRange equal to HighExcluRange is accepted.
             if (isoOptions.LowExcluRange > isoOptions.HighExcluRange)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.UNSUPPORTED_VALUE,
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE,
                     "LowExcluRange (" + isoOptions.LowExcluRange + ") is higher than HighExcluRange (" + isoOptions.HighExcluRange + ")");
             }
 

@@ -32,7 +32,7 @@ namespace ImageGear.Vector
 		/// <param name="channelDepths"><para>An array of integers, specifying the number of bits per channel.</para></param> 
 		public ImGearVectPage(int width, int height, ImGearColorSpace colorSpace, int[] channelDepths)
 		{
-			SetDIB(ImGearDIB.Create(width, height, colorSpace, channelDepths, false));
+			InternalDIB = ImGearDIB.Create(width, height, colorSpace, channelDepths, false);
 
 			try
 			{
@@ -41,7 +41,7 @@ namespace ImageGear.Vector
 			catch (System.Exception e)
 			{
                 vectorData = null;
-				ImGearException.ThrowError(ImGearErrorCodes.IGE_FAILURE, e.Message);
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, e.Message);
 			}
 		}
 
@@ -62,7 +62,7 @@ namespace ImageGear.Vector
 		///  
 		 internal ImGearVectPage(ImGearDIB dib)
 		{
-			SetDIB(dib.Clone());
+			InternalDIB = dib.Clone();
 
 			try
 			{
@@ -71,7 +71,7 @@ namespace ImageGear.Vector
 			catch (System.Exception e)
 			{
 				vectorData = null;
-				ImGearException.ThrowError(ImGearErrorCodes.IGE_FAILURE, e.Message);
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, e.Message);
 			}
 		}
 
@@ -207,8 +207,8 @@ namespace ImageGear.Vector
 			{
 				ImGearDIB dst = ImGearDIB.Create((int)(DIB.Width * scaleX + 0.5), (int)(DIB.Height * scaleY + 0.5),
 					DIB.ColorSpace, DIB.ChannelDepths, false);
-				ImGearDIB.CopyToRgn(dst, DIB);
-				SetDIB(dst);
+				ImGearDIB.CopyAttributes(dst, DIB);
+				InternalDIB = dst;
 			}
 		}
 
@@ -242,8 +242,8 @@ namespace ImageGear.Vector
 				vectorData.SetRectangle(DIB.Width, DIB.Height, ref rect);
 
 			ImGearDIB dst = ImGearDIB.Create(rect.Width, rect.Height, DIB.ColorSpace, DIB.ChannelDepths, false);
-			ImGearDIB.CopyToRgn(dst, DIB);
-			SetDIB(dst);
+			ImGearDIB.CopyAttributes(dst, DIB);
+			InternalDIB = dst;
 		}
 
 		private ImGearRasterPage RasterizeInternal()
@@ -307,7 +307,7 @@ namespace ImageGear.Vector
 				vectorData.FillDibInfo(ref dibInfo);
 
 				// Copy the bitmap buffer and destroy the unmanaged part
-				Marshal.Copy(dibInfo.lpBuffer, ((ImGearDIB)dst.DIB).GetImage().Content, 0, 
+				Marshal.Copy(dibInfo.lpBuffer, (byte[])((ImGearDIB)dst.DIB).GetImage().Content, 0, 
 					((ImGearDIB)dst.DIB).GetImage().Content.Length);
 				Marshal.FreeHGlobal(dibInfo.lpBuffer);
 			}
@@ -332,8 +332,8 @@ namespace ImageGear.Vector
 					NativeVectorMethods.GprVectDataResize(vectorData.NativeHandle, DIB.Width, DIB.Height, width, height, x, y, 0);
 
 				ImGearDIB dst = ImGearDIB.Create(width, height, DIB.ColorSpace, DIB.ChannelDepths, false); 
-				ImGearDIB.CopyToRgn(dst, DIB);
-				SetDIB(dst);
+				ImGearDIB.CopyAttributes(dst, DIB);
+				InternalDIB = dst;
 			}
 		}
 
@@ -346,8 +346,8 @@ namespace ImageGear.Vector
 					vectorData.SetExtent(DIB.Width, DIB.Height, newWidth, newHeight);
 
 				ImGearDIB dst = ImGearDIB.Create(newWidth, newHeight, DIB.ColorSpace, DIB.ChannelDepths, false); 
-				ImGearDIB.CopyToRgn(dst, DIB);
-				SetDIB(dst);
+				ImGearDIB.CopyAttributes(dst, DIB);
+				InternalDIB = dst;
 			}
 		}
 

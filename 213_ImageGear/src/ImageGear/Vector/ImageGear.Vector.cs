@@ -3,6 +3,8 @@ using System.Drawing;
 using App.VectorInterop;
 using ImageGear.Core;
 using U3D;
+using App.Metadata;
+using ColorConversion;
 
 namespace ImageGear.Vector
 {
@@ -23,7 +25,7 @@ namespace ImageGear.Vector
         /// </summary>
         public ImGearVectorData()
         {
-            NativeVectorMethods.FormatRegistry.LoadFromDirectory("");
+            NativeVectorMethods.NativeLibraryInfo.LoadFromDirectory("");
         }
 
         /// <summary>
@@ -823,11 +825,11 @@ namespace ImageGear.Vector
 
             ImGearColorSpaceIDs dstSpaceId;
             int dstNumChans;
-            // Any colour space carrying the ALPHA flag is converted to ALPHA_R8G8B8, which keeps
+            // Any colour space carrying the Alpha flag is converted to RGBA, which keeps
             // the alpha channel. All others go to R8G8B8.
-            if ((srcSpaceId & ImGearColorSpaceIDs.ALPHA) != ImGearColorSpaceIDs.NONE)
+            if ((srcSpaceId & ImGearColorSpaceIDs.Alpha) != ImGearColorSpaceIDs.NONE)
             {
-                dstSpaceId = ImGearColorSpaceIDs.ALPHA_R8G8B8;
+                dstSpaceId = ImGearColorSpaceIDs.RGBA;
                 dstNumChans = 4;
 
                 ImGearVectorColorEx colorEx = new ImGearVectorColorEx();
@@ -837,13 +839,13 @@ namespace ImageGear.Vector
             }
             else
             {
-                dstSpaceId = ImGearColorSpaceIDs.R8G8B8;
+                dstSpaceId = ImGearColorSpaceIDs.RGB;
                 dstNumChans = 3;
             }
 
-            ColorTransformBase transform = null;
+            ColorTransform transform = null;
             ImGearColorSpace dstSpace = new ImGearColorSpace(dstSpaceId);
-            transform = PixelTransformFactory.a((ImGearRasterPage)raster, dstSpace);
+            transform = ColorConversionFactory.CreatePageTransform((ImGearRasterPage)raster, dstSpace);
 
             int width = raster.DIB.Width;
             // This holds one converted scanline at 3 or 4 bytes per pixel. For example, width 640
@@ -853,8 +855,8 @@ namespace ImageGear.Vector
             int rowBytes;
             // A row stride is needed only for contiguous buffers, where all rows share one array.
             // Scanline buffers keep one array per row, and rowBytes is unused for them.
-            if (raster.DIB is ContiguousDibBuffer)
-                rowBytes = ((ContiguousDibBuffer)raster.DIB).ct();
+            if (raster.DIB is ArrayDIB)
+                rowBytes = ((ArrayDIB)raster.DIB).GetRowStride();
             else
                 rowBytes = 0;
             // The index is not reset per row, so pixels continue row after row through buf.
@@ -868,11 +870,11 @@ namespace ImageGear.Vector
                 {               
                    int iBuffer = 0;
                     ImGearArrayRef bitmapScanLine;
-                    if (raster.DIB is ContiguousDibBuffer)
-                        bitmapScanLine = new ImGearArrayRef(((ContiguousDibBuffer)raster.DIB).a, row * rowBytes);
+                    if (raster.DIB is ArrayDIB)
+                        bitmapScanLine = new ImGearArrayRef(((ArrayDIB)raster.DIB).Pixels, row * rowBytes);
                     else
-                        bitmapScanLine = new ImGearArrayRef(((ScanlineDibBuffer)raster.DIB).a[row], 0);
-                    ((ColorTransform)transform).Transform(bitmapScanLine, scanLine, width);
+                        bitmapScanLine = raster.DIB.GetRaster(row);
+                    transform.Transform(bitmapScanLine, scanLine, width);
 
                     for (int col = 0; col < width; col++)
                     {
@@ -936,33 +938,33 @@ namespace ImageGear.Vector
             {
                 // Each failure raises a warning and returns false rather than throwing, so the
                 // first failing condition is the only one reported.
-                ImGearWarning.a(ImGearErrorCodes.BAD_ARG, "igDocument is null!");
+                ImGearWarning.Warning(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "igDocument is null!");
                 return false;                
             }
 
             if (!HasMultiplePages(document))
             {
-                ImGearWarning.a(ImGearErrorCodes.BAD_ARG, "Not enough slices for 3D image visualization!");
+                ImGearWarning.Warning(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Not enough slices for 3D image visualization!");
                 return false;                
             }
 
             if (!HasUniformDimensions(document))
             {
-                // The colour space and bit depth mismatches below also use INCOMPATIBLE_DIMENSIONS
+                // The colour space and bit depth mismatches below also use VALUES_ARE_INCOMPATIBLE
                 // as their code. Only the message tells them apart.
-                ImGearWarning.a(ImGearErrorCodes.INCOMPATIBLE_DIMENSIONS, "All the slices for 3D visualization must have the same dimension!");
+                ImGearWarning.Warning(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "All the slices for 3D visualization must have the same dimension!");
                 return false;
             }
 
             if (!HasUniformColorSpace(document))
             {
-                ImGearWarning.a(ImGearErrorCodes.INCOMPATIBLE_DIMENSIONS, "All the slices for 3D visualization must have the same color space!");
+                ImGearWarning.Warning(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "All the slices for 3D visualization must have the same color space!");
                 return false;
             }
 
             if (!HasUniformBitDepth(document))
             {
-                ImGearWarning.a(ImGearErrorCodes.INCOMPATIBLE_DIMENSIONS, "All the slices for 3D visualization must have the same bit depth!");
+                ImGearWarning.Warning(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "All the slices for 3D visualization must have the same bit depth!");
                 return false;
             }
 
@@ -971,7 +973,7 @@ namespace ImageGear.Vector
             // page.
             if (!IsBitDepthSupported(document))
             {
-                ImGearWarning.a(ImGearErrorCodes.NOT_SUPPORTED, "Unsupported bit depth for 3D visualization!");
+                ImGearWarning.Warning(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Unsupported bit depth for 3D visualization!");
                 return false;
             }
 

@@ -29,17 +29,15 @@ namespace ImageGear.Formats.CAD
 		/// </summary>
 		private static void CheckLicense()
 		{
-			// The shown code does not bear out what ImGearLicense.a and ImGearLicense.g do with
-			// their arguments, so the validity is taken only from the value g returns.
-			ImGearLicense.a(ImGearLicenseFeature.Formats_CAD, 10);
+			ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.AUTOCAD, 10);
 
 			// Check the license for the CAD format
-			bool bValid = ImGearLicense.g();
+			bool bValid = ImGearLicense.IsLicensed();
 
 			if ( !bValid )
 			{
                 // The message names CAD, and the same check runs for both DWG and DXF.
-                ImGearException.ThrowError(ImGearErrorCodes.NotLicensed, "CAD is not licensed.");
+                ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, "CAD is not licensed.");
 			}
 		}
 
@@ -77,9 +75,9 @@ namespace ImageGear.Formats.CAD
 			CheckLicense();
 
 			IImGearFormat f;
-			// DwgFormatBase.mg serialises native loading, CAD_init and setting the licence info,
+			// DwgFormatBase.SyncRoot serialises native loading, CAD_init and setting the licence info,
 			// so concurrent DWG and DXF creation cannot interleave these steps.
-			lock (DwgFormatBase.mg)
+			lock (DwgFormatBase.SyncRoot)
 			{
 				f = CreateDwgFormatCore(libraryPath);
 			}
@@ -122,7 +120,7 @@ namespace ImageGear.Formats.CAD
 			IImGearFormat f;
 			// This takes the same lock as CreateDWGFormat, because both formats share one native
 			// CAD library and engine state.
-			lock (DwgFormatBase.mg)
+			lock (DwgFormatBase.SyncRoot)
 			{
 				f = CreateDxfFormatCore(libraryPath);
 			}
@@ -134,7 +132,7 @@ namespace ImageGear.Formats.CAD
 		/// <summary>
 		/// The CAD library is loaded and initialised first, then the vector library, and licence
 		/// data is passed to both before a format object is returned. Call this only while holding
-		/// DwgFormatBase.mg.
+		/// DwgFormatBase.SyncRoot.
 		/// </summary>
 		private static IImGearFormat CreateDwgFormatCore(string libraryPath)
 		{
@@ -157,7 +155,7 @@ namespace ImageGear.Formats.CAD
 
 		/// <summary>
 		/// This mirrors CreateDwgFormatCore step for step and differs only in the object it
-		/// returns. Keep the two in step and call this only under DwgFormatBase.mg.
+		/// returns. Keep the two in step and call this only under DwgFormatBase.SyncRoot.
 		/// </summary>
 		private static IImGearFormat CreateDxfFormatCore(string libraryPath)
 		{

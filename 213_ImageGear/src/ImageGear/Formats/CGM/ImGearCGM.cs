@@ -10,10 +10,10 @@ namespace ImageGear.Formats.CGM
 	{
 		private static void LicenseCheck()
 		{
-			ImGearLicense.RequestFeature(ImGearLicenseFeature.ImGearCGM, ImGearLicenseFeatureComponent.Format);
+			ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.CGM, 10);
 			bool licensed = ImGearLicense.IsLicensed();
 			if (!licensed)
-				ImGearException.ThrowError(ImGearErrorCodes.imFileNotLicensed, "CGM is not licensed.");
+				ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, "CGM is not licensed.");
 		}
 
         /// <summary>
@@ -42,7 +42,7 @@ namespace ImageGear.Formats.CGM
         {
             // The library path must be set before the licence info and before the format object is
             // created, since both go through the native registry.
-            NativeVectorMethods.FormatRegistry.SetLibraryPath(aFormatLibPath);
+            NativeVectorMethods.NativeLibraryInfo.LoadFromDirectory(aFormatLibPath);
             NativeVectorMethods.GpbVectSetLicenseInfo(NativeVectorMethods.EncodedKeyData);
             return new CgmFormat();
         }

@@ -18,13 +18,11 @@ namespace ImageGear.Formats.DWF
         // check for a valid license before loading the DWF libraries.
         private static void CheckLicense()
         {
-            // The feature is locked first. CheckInOnly then reports whether the lock produced a
-            // valid licence.
-            ImGearLicense.LockFeature(ImGearLicenseFeature.VECTOR, 10);
-            bool valid = ImGearLicense.CheckInOnly();
+            ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.DWF, 10);
+            bool valid = ImGearLicense.IsLicensed();
             if (!valid)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.FORMAT_NOT_LICENSED, "DWF is not licensed.");
+                ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, "DWF is not licensed.");
             }
         }
 

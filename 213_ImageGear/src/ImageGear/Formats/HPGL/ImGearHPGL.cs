@@ -29,15 +29,15 @@ namespace ImageGear.Formats.HPGL
 		/// </summary>
 		private static void CheckLicense()
 		{
-			// This reuses the Formats_CAD feature, so one CAD licence enables HPGL too.
-			ImGearLicense.a(ImGearLicenseFeature.Formats_CAD, 10);
+			// This reuses the CAD feature, so one CAD licence enables HPGL too.
+			ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.AUTOCAD, 10);
 
 			// Check the license for the HPGL format
-			bool bValid = ImGearLicense.g();
+			bool bValid = ImGearLicense.IsLicensed();
 
 			if ( !bValid )
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.NotLicensed, "HPGL is not licensed.");
+				ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, "HPGL is not licensed.");
 			}
 		}
 

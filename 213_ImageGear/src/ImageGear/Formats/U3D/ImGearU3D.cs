@@ -15,11 +15,11 @@ namespace ImageGear.Formats.U3D
 
 		private static void CheckLicense()
 		{
-			ImGearLicense.SetFeature(ImGearLicenseFeature.UniversalMetafile, 10);
-			bool valid = ImGearLicense.ValidLicense;
+			ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.U3D, 10);
+			bool valid = ImGearLicense.IsLicensed();
 
 			if (!valid)
-				ImGearException.ThrowError(ImGearErrorCodes.NoLicense, "U3D is not licensed.");
+				ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, "U3D is not licensed.");
 		}
 
 		/// <summary>
@@ -41,7 +41,7 @@ namespace ImageGear.Formats.U3D
 			CheckLicense();
 			// Loading and licensing the native library touch process-wide state, so concurrent
 			// callers are serialized on the shared lock.
-			lock(U3DFormat.SyncRoot)
+			lock(U3DFormat.lockObject)
 			{
 				return Init(libraryPath);
 			}

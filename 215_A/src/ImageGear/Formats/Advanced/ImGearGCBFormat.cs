@@ -3,6 +3,8 @@ using System.Collections;
 
 using ImageGear.Core;
 using ImageGear.Formats;
+using App.Metadata;
+using Codecs;
 
 namespace ImageGear.Formats.Advanced
 {
@@ -11,7 +13,7 @@ namespace ImageGear.Formats.Advanced
 	/// <summary>
 	/// XBitMap, XBM, image format handler.
 	/// </summary>
-	internal class ImGearGCBFormat : ImGearLogicalFormat
+	internal class ImGearGCBFormat : RasterFormatBase
 	{
 		public enum PixelType
 		{
@@ -22,7 +24,7 @@ namespace ImageGear.Formats.Advanced
 
 		#region ImGearGCBHeader class
 
-		public class ImGearGCBHeader : ImGearHeader
+		public class ImGearGCBHeader : FormatInfoBase
 		{
 			public int Width;
 			public int Height;
@@ -33,41 +35,41 @@ namespace ImageGear.Formats.Advanced
 			public ImGearGCBHeader()
 			{
 				Resolution = new ImGearResolution();
-				Resolution.Units = ImGearResolutionUnits.INCH;
+				Resolution.Units = ImGearResolutionUnits.INCHES;
 				Resolution.XNumerator = Resolution.YNumerator = 300;
 				Resolution.XDenominator = Resolution.YDenominator = 1;
 			}
 
 			//-----------------------------------
-			private int ReadNumber(KF stream)
+			private int ReadNumber(EndianStream stream)
 			{
 				int val = 0;
 				byte Byte;
 
 				do
 				{
-					Byte = stream.UB();
+					Byte = stream.ReadByte();
 					if (Byte >= '0' && Byte <= '9')
 						break;
-				} while (stream.PB < stream.QB - 1);
+				} while (stream.Position < stream.Length - 1);
 
 				val = Byte - '0';
 
 				do
 				{
-					Byte = stream.UB();
+					Byte = stream.ReadByte();
 					if (Byte > ')' && Byte < '@')
 						val = val * 10 + Byte - '0';
 
 					if (Byte <= ')' || Byte >= '@')
 						break;
-				} while (stream.PB < stream.QB - 1);
+				} while (stream.Position < stream.Length - 1);
 
 				return val;
 			}
 
 			//-----------------------------------
-			private int ReadDefineValue(KF stream, string name)
+			private int ReadDefineValue(EndianStream stream, string name)
 			{
 				int val = 0;
 
@@ -78,31 +80,32 @@ namespace ImageGear.Formats.Advanced
 			}
 
 			//-----------------------------------
-			public void Read(KF stream)
+			public void Read(EndianStream stream)
 			{
 				Width = ReadDefineValue(stream, "_width");
 				Height = ReadDefineValue(stream, "_height");
 
 				if (Height == 0 || Width == 0)
-					ImGearException.ThrowError(ImGearErrorCodes.INVALID_STREAM,
-						ImGearResString.FormatErrors(FormatErrorNos.FE_INVALID_IMAGE_SIZE));
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_IMAGE_DIMENSIONS);
 
 				ImGearGCBFormat.FindString(stream, "bits[]", 0);
-				long res = stream.PB;
+				long res = stream.Position;
 
 				if (ImGearGCBFormat.FindString(stream, "char", "char".Length + 5))
-					res = stream.PB;
+					res = stream.Position;
 
-				stream.SB(res, SeekOrigin.STREAM_BEGIN);
+				stream.Seek(res, IGSeekOrigin.BEGIN);
 
 				if (ImGearGCBFormat.FindString(stream, "unsigned short", "unsigned short".Length + 5))
 					FileType = PixelType.PIXEL_SHORT;
 				else
 				{
-					stream.SB(res, SeekOrigin.STREAM_BEGIN);
+					stream.Seek(res, IGSeekOrigin.BEGIN);
 
 					if (ImGearGCBFormat.FindString(stream, "unsigned char", "unsigned char".Length + 5))
 						FileType = PixelType.PIXEL_CHAR;
+					else
+						stream.Seek(res, IGSeekOrigin.BEGIN);
 				}
 
 				base.Palette = new ImGearRGBQuad[2];
@@ -111,7 +114,7 @@ namespace ImageGear.Formats.Advanced
 			}
 
 			//-----------------------------------
-			public override ImGearCompressions Compression
+			public override ImGearCompressions CommonCompression
 			{
 				get
 				{
@@ -124,7 +127,7 @@ namespace ImageGear.Formats.Advanced
 
 		#region ImGearGCBStructure class
 		
-		public class ImGearGCBStructure : ImGearFormatStructure
+		public class ImGearGCBStructure : FormatOptions
 		{
 		}
 
@@ -145,6 +148,10 @@ namespace ImageGear.Formats.Advanced
 		#endregion	// end of Constants
 
 		protected byte[] EndOfLine = new byte[] {13, 10};
+
+		// The compressions the format supports, as InitFormatInfo names them (the core's format base
+		// keeps no such field).
+		protected string SupportedCompressions;
 
 		protected int[] hBuff = new int[] {
 			-3 /*00*/, -3 /*01*/, -3 /*02*/, -3 /*03*/,
@@ -228,15 +235,15 @@ namespace ImageGear.Formats.Advanced
 		//-----------------------------------
 		private void InitFormatInfo()
 		{
-			base.FormatType = ImGearFormats.GEAR_GCB;
-			FormatName = SRes.String(SRes.FORMAT_NAME_9);
-			FormatDesc = SRes.String(SRes.FORMAT_DESCR_9);
+			base.formatId = ImGearFormats.XBM;
+			formatName = SRes.String(SRes.FORMAT_NAME_9);
+			fullFormatName = SRes.String(SRes.FORMAT_DESCR_9);
 			SupportedCompressions = SRes.String(SRes.FORMAT_COMPS_9);
-			DefaultExt = SRes.String(SRes.FORMAT_DEFEXT_9);
+			defaultFileExtension = SRes.String(SRes.FORMAT_DEFEXT_9);
 		}
 
 		//-----------------------------------
-		public static bool FindString(KF stream, string strFind, int Count)
+		public static bool FindString(EndianStream stream, string strFind, int Count)
 		{
 			bool found = false;
 
@@ -244,7 +251,7 @@ namespace ImageGear.Formats.Advanced
 			string str;
 			bool FindLimit = (Count == 0) ? false : true;
 
-			stream.VB(buff, 1, buff.Length - 1);
+			stream.Read(buff, 1, buff.Length - 1);
 			if (FindLimit)
 				Count -= (buff.Length - 1);
 			do
@@ -252,7 +259,7 @@ namespace ImageGear.Formats.Advanced
 				for (int i = 0; i < buff.Length - 1; i++)
 					buff[i] = buff[i + 1];
 
-				buff[buff.Length - 1] = stream.UB();
+				buff[buff.Length - 1] = stream.ReadByte();
 
 				str = System.Text.Encoding.ASCII.GetString(buff, 0, strFind.Length);
 				if (String.Compare(str, strFind) == 0)
@@ -267,53 +274,60 @@ namespace ImageGear.Formats.Advanced
 
 				if (found)
 					break;
-			} while (stream.PB < stream.QB - 1);
+			} while (stream.Position < stream.Length - 1);
 
-			if (stream.PB == stream.QB - 1)
-				ImGearException.ThrowError(ImGearErrorCodes.INVALID_STREAM, "i_end_of_file");
+			if (stream.Position == stream.Length - 1)
+				ImGearException.ThrowError(ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "i_end_of_file");
 
 			return found;
 		}
 
 		//-----------------------------------
-		public override ImGearFormatStructure CreateStructure()
+		public override FormatOptions GetOptions()
 		{
 			ImGearGCBStructure Structure = new ImGearGCBStructure();
 			return Structure;
 		}
 
 		//-----------------------------------
-		public override int GetOptimalStripSize(KF stream, ImGearFormatStructure pStructure)
+		// An XBM file holds one image.
+		public override int GetPageCount(EndianStream stream, FormatOptions pStructure)
 		{
 			return 1;
 		}
 
 		//-----------------------------------
-		public override RM CreateCompressionObject(ImGearRasterPage rasterPage,
-			ImGearFormatStructure pStructure, ImGearCompressions compression,
+		public int GetOptimalStripSize(EndianStream stream, FormatOptions pStructure)
+		{
+			return 1;
+		}
+
+		//-----------------------------------
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage rasterPage,
+			FormatOptions pStructure, ImGearCompressions compression,
 			ImGearSaveOptions saveOptions, bool CheckOnPlatform)
 		{
 			ImGearGCBStructure gcbStruct = (ImGearGCBStructure)pStructure;
 			ArrayList compPalette = new ArrayList();
 
-			compPalette.Add(new ImGearPaletteItem(ImGearColorSpaceIDs.Binary,
+			compPalette.Add(new PixelFormat(ImGearColorSpaceIDs.I,
 				1, 0, null));
 
-			RM compObj = AN.U(rasterPage, compPalette,
+			ConversionResult compObj = RasterConversion.PrepareForSave(rasterPage, compPalette,
 				saveOptions, CheckOnPlatform);
 
 			return compObj;
 		}
 
 		//-----------------------------------
-		private void CreateXBMInfoHeaderText(KF stream, string strDescription)
+		private void CreateXBMInfoHeaderText(EndianStream stream, string strDescription)
 		{
 			byte[] buffer = System.Text.Encoding.ASCII.GetBytes(strDescription);
-			stream.XB(buffer);
+			stream.WriteBytes(buffer);
 		}
 
 		//-----------------------------------
-		private void FillxBMInfoHeader(ImGearRasterPage rasterPage, KF stream)
+		private void FillxBMInfoHeader(ImGearRasterPage rasterPage, EndianStream stream)
 		{
 			byte[] so;
 
@@ -323,25 +337,25 @@ namespace ImageGear.Formats.Advanced
 
 			so = System.Text.Encoding.ASCII.GetBytes( rasterPage.DIB.Width.ToString() );
 			
-			stream.XB(so);
-			stream.XB(EndOfLine);
+			stream.WriteBytes(so);
+			stream.WriteBytes(EndOfLine);
 
 			s = ImGearGCBFormat.DEFINE + " " + ImGearGCBFormat.HEIGHT + "_" + SRes.String(SRes.KEY_RASTER)
 				+ " ";
 			CreateXBMInfoHeaderText(stream, s);
 
 			so = System.Text.Encoding.ASCII.GetBytes( rasterPage.DIB.Height.ToString() );
-			stream.XB(so);
-			stream.XB(EndOfLine);
+			stream.WriteBytes(so);
+			stream.WriteBytes(EndOfLine);
 
 			s = ImGearGCBFormat.STATIC + " "  + ImGearGCBFormat.UNSIGNED + " "  + ImGearGCBFormat.CHAR + " "
 				+ "bits[] = {";
 			CreateXBMInfoHeaderText(stream, s);
-			stream.XB(EndOfLine);
+			stream.WriteBytes(EndOfLine);
 		}
 
 		//-----------------------------------
-		private void WriteHexByte(KF stream, byte buff)
+		private void WriteHexByte(EndianStream stream, byte buff)
 		{
 			int i;
 			int nBits = 8;
@@ -367,12 +381,12 @@ namespace ImageGear.Formats.Advanced
 			else
 				lByte = (byte)('a' + lByte - 10);
 
-			stream.XB((byte)hByte);
-			stream.XB((byte)lByte);
+			stream.WriteByteValue((byte)hByte);
+			stream.WriteByteValue((byte)lByte);
 		}
 
 		//-----------------------------------
-		private void WriteHexBity(KF stream, byte bt)
+		private void WriteHexBity(EndianStream stream, byte bt)
 		{
 			CreateXBMInfoHeaderText(stream, "0x");
 			WriteHexByte(stream, bt);
@@ -380,28 +394,28 @@ namespace ImageGear.Formats.Advanced
 		}
 
 		//-----------------------------------
-		private void WritexBMByteBuff(KF stream, byte[] buffer, int nBytes, ref int HexItem)
+		private void WritexBMByteBuff(EndianStream stream, byte[] buffer, int nBytes, ref int HexItem)
 		{
 			int i = 0;
 			while (i < nBytes)
 			{
 				if (HexItem == 0)
-					stream.XB((byte)' ');
+					stream.WriteByteValue((byte)' ');
 
 				WriteHexBity(stream, buffer[i]);
 
 				if (HexItem == 16)
 				{
 					HexItem = 0;
-					stream.XB(EndOfLine);
+					stream.WriteBytes(EndOfLine);
 				}
 				i += 1; HexItem += 1;
 			}
 		}
 
 		//-----------------------------------
-		private void WritePixelData(ImGearRasterPage rasterPage, KF stream, ImGearGCBStructure pStructure,
-			RM compObj, ImGearGCBHeader gcbHeader)
+		private void WritePixelData(ImGearRasterPage rasterPage, EndianStream stream, ImGearGCBStructure pStructure,
+			ConversionResult compObj, ImGearGCBHeader gcbHeader)
 		{
 			int BytesPerScrLine = ((rasterPage.DIB.Width % 8) == 0) ? 
 				(rasterPage.DIB.Width / 8) : 
@@ -415,8 +429,8 @@ namespace ImageGear.Formats.Advanced
 			int HexItem = 0;
 			for (int nYs = 0; nYs < rasterPage.DIB.Height; nYs++)
 			{
-				target = compObj.K(rasterPage.DIB, nYs, compObj);
-				TL.S((int[])target.Content, memBuffer, target.Offset, memBytesPerScrLine);
+				target = compObj.RowFetcher(rasterPage.DIB, nYs, compObj);
+				PixelStorage.UnpackRow((int[])target.Content, memBuffer, target.Offset, memBytesPerScrLine);
 
 				array = (byte[])memBuffer;
 				WritexBMByteBuff(stream, array, BytesPerScrLine, ref HexItem);
@@ -424,15 +438,15 @@ namespace ImageGear.Formats.Advanced
 		}
 
 		//-----------------------------------
-		public override void SaveData(ImGearRasterPage rasterPage, KF stream, int page_num, 
-			ImGearCompressions eComp, ImGearSavingModes eMode, ImGearSaveOptions saveOptions, ImGearFormatStructure pStructure)
+		public override void WritePage(ImGearRasterPage rasterPage, EndianStream stream, int page_num, 
+			ImGearCompressions eComp, ImGearSavingModes eMode, ImGearSaveOptions saveOptions, FormatOptions pStructure)
 		{
 			ImGearGCBStructure gcbStruct = (ImGearGCBStructure)pStructure;
 
-			RM compObject = base.CreateCompressionObject(rasterPage, pStructure, eComp, saveOptions);
+			ConversionResult compObject = base.GetSavingParams(rasterPage, pStructure, eComp, saveOptions);
 			if (compObject == null)
 				ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION,
-					SRes.String(SRes.KEY_FMT_WRITE_IMPOSSIBLE), (int)ImGearFormats.GEAR_GCB, (int)eComp);
+					SRes.String(SRes.KEY_FMT_WRITE_IMPOSSIBLE), (int)ImGearFormats.XBM, (int)eComp);
 
 			using (compObject)
 			{
@@ -442,15 +456,15 @@ namespace ImageGear.Formats.Advanced
 			FillxBMInfoHeader(rasterPage, stream);
 			WritePixelData(rasterPage, stream, gcbStruct, compObject, newHeader);
 			
-			stream.SB(-1, SeekOrigin.STREAM_CURRENT);
+			stream.Seek(-1, IGSeekOrigin.CURRENT);
 			CreateXBMInfoHeaderText(stream, "};");
-			stream.XB(EndOfLine);
+			stream.WriteBytes(EndOfLine);
 
 			}	// end of "using"
 		}
 
 		//-----------------------------------
-		public override ImGearRasterPage CreateImage(ImGearHeader pHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase pHeader)
 		{
 			ImGearGCBHeader gcbHeader = (ImGearGCBHeader)pHeader;
 			ImGearRasterPage rasterPage = null;
@@ -458,7 +472,7 @@ namespace ImageGear.Formats.Advanced
 			int[] DimOrder = new int[] {1};
 			
 			rasterPage = new ImGearRasterPage(gcbHeader.Width, gcbHeader.Height,
-				new ImGearColorSpace(ImGearColorSpaceIDs.Binary), DimOrder, false);
+				new ImGearColorSpace(ImGearColorSpaceIDs.I), DimOrder, false);
 
 			rasterPage.DIB.ImageResolution = gcbHeader.Resolution;
 			rasterPage.Metadata.Child = gcbHeader.Metadata;
@@ -467,7 +481,7 @@ namespace ImageGear.Formats.Advanced
 		}
 
 		//-----------------------------------
-		public override bool IsValidFormat(KF stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			bool result = false;
 
@@ -475,11 +489,11 @@ namespace ImageGear.Formats.Advanced
 
 			int buffSize = 50;
 			byte[] buff = new byte[buffSize];
-			DAB.O(buff, (byte)0);
+			Array.Clear(buff, 0, buff.Length);
 
-			if (stream.QB > buffSize)
+			if (stream.Length > buffSize)
 			{
-				stream.VB(buff, 0, buff.Length);
+				stream.Read(buff, 0, buff.Length);
 				if (buff[0] == '#' && 
 					buff[1] == 'd' &&
 					buff[2] == 'e' &&
@@ -514,8 +528,8 @@ namespace ImageGear.Formats.Advanced
 		}
 
 		//-----------------------------------
-		public override ImGearHeader CreateHeader(KF stream,
-			int page_num, bool fReadMetadata, ImGearFormatStructure pHeader)
+		public override FormatInfoBase DecodeHeader(EndianStream stream,
+			int page_num, bool fReadMetadata, FormatOptions pHeader)
 		{
 			ImGearGCBHeader newHeader = new ImGearGCBHeader();
 
@@ -523,8 +537,8 @@ namespace ImageGear.Formats.Advanced
 			
 			if (fReadMetadata)
 			{
-				newHeader.Metadata = new ImGearMetadataTree((ImGearMetadataFormats)ImGearFormats.GEAR_GCB,
-					(int)ImGearFormats.GEAR_GCB);
+				newHeader.Metadata = new ImGearMetadataTree((ImGearMetadataFormats)ImGearFormats.XBM,
+					(int)ImGearFormats.XBM);
 			}
 
 			return newHeader;
@@ -537,12 +551,12 @@ namespace ImageGear.Formats.Advanced
 		}
 
 		//-----------------------------------
-		private byte HexValue(KF stream)
+		private byte HexValue(EndianStream stream)
 		{
 			byte hexValue = (byte)0;
 
 			byte c1, c2;
-			c1 = stream.UB(); c2 = stream.UB();
+			c1 = stream.ReadByte(); c2 = stream.ReadByte();
 
 			byte b1 = (byte)hBuff[c1];
 			byte b2 = (byte)hBuff[c2];
@@ -553,7 +567,7 @@ namespace ImageGear.Formats.Advanced
 		}
 
 		//-----------------------------------
-		private void ReadHexData(KF stream, int WidthBytes, ImGearGCBHeader gcbHeader,
+		private void ReadHexData(EndianStream stream, int WidthBytes, ImGearGCBHeader gcbHeader,
 			byte[] memBuffer)
 		{
 			int index = 0;
@@ -570,17 +584,17 @@ namespace ImageGear.Formats.Advanced
 		}
 
 		//-----------------------------------
-		public override void ReadData(ImGearRasterPage rasterPage, KF stream, ImGearHeader pHeader)
+		public override void DecodePixels(ImGearRasterPage rasterPage, EndianStream stream, FormatInfoBase pHeader)
 		{
 			ImGearGCBHeader gcbHeader = (ImGearGCBHeader)pHeader;
 
-			AP dib = (AP)rasterPage.DIB;
+			RunLengthDib dib = (RunLengthDib)rasterPage.DIB;
 
 			int BytesPerScrLine = ((dib.Width % 8) == 0) ? 
 				(dib.Width / 8) : ((dib.Width / 8) + 1);
 			int memBytesPerScrLine = ImGearGCBFormat.AlignedWidthBytes(dib.Width, 1);
 			byte[] memBuffer = new byte[memBytesPerScrLine];
-			int[] lineM = TL.O(dib.Width);
+			int[] lineM = PixelStorage.CreateRowBuffer(dib.Width);
 
 			try
 			{
@@ -588,18 +602,18 @@ namespace ImageGear.Formats.Advanced
 				for (nYs = 0; nYs < dib.Height; nYs++)
 				{
 					ReadHexData(stream, BytesPerScrLine, gcbHeader, memBuffer);
-					TL.R(memBuffer, 0, lineM, dib.Width);
+					PixelStorage.a(memBuffer, 0, lineM, dib.Width);
 
-					dib.F[nYs] = TL.P(lineM);
+					dib.RowRuns[nYs] = PixelStorage.PackRow(lineM);
 				}
 			}
 			catch (System.IO.EndOfStreamException)
 			{
-				ImGearWarning.D(ImGearErrorCodes.UNEXPECTED_EOF, "i_unexpected_eof");
+				ImGearWarning.Warning(ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "i_unexpected_eof");
 			}
 			finally
 			{
-				stream.SB(0, SeekOrigin.STREAM_BEGIN);
+				stream.Seek(0, IGSeekOrigin.BEGIN);
 			}
 		}
 	}

@@ -17,33 +17,33 @@ namespace ImageGear.Formats.JPEG2K
       {
           // Every key ReadParameters looks up must be registered here; a missing key would make
           // its GetByName lookup come back empty.
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(282), 0));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(301), ImGearJPEG2KFilters.AUTO));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(328), ImGearJPEG2KType.FILE_FORMAT));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(349), 0));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(376), 0));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(395), 0));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(282), 0));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(301), ImGearJPEG2KFilters.AUTO));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(328), ImGearJPEG2KType.FILE_FORMAT));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(349), 0));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(376), 0));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(395), 0));
           // -1 is the default precision, and -1.0 the default target ratio two lines below.
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(416), -1));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(443), ImGearJPEG2KModes.FAST));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(452), -1.0));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(485), 64));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(512), true));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(535), ImGearJPEG2KProgressionOrders.LRCP));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(568), ImGearJPEG2KCodeBlockStyles.ALL_OFF));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(416), -1));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(443), ImGearJPEG2KModes.FAST));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(452), -1.0));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(485), 64));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(512), true));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(535), ImGearJPEG2KProgressionOrders.LRCP));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(568), ImGearJPEG2KCodeBlockStyles.ALL_OFF));
           // An empty rate array gives a rate count of 0 in NativeSettings.
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(597), new double[0]));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(624), 0));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(643), 0));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(664), 0));
-          parameters.B(new ImGearControlParameter(Grades.IMC.B(701), ImGearJPEG2KCpuOptimizationMode.EnableAll));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(597), new double[0]));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(624), 0));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(643), 0));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(664), 0));
+          parameters.Add(new ImGearControlParameter(Grades.IMC.B(701), ImGearJPEG2KCpuOptimizationMode.EnableAll));
       }  //  SetDefaultParameters
 
       /// <summary>
       /// Each cast must match the value type registered in SetDefaultParameters; a value stored
       /// with another boxed type throws InvalidCastException.
       /// </summary>
-      static internal Grades.TZ ReadParameters(ImGearFormatParameters param)
+      static internal Codecs.FormatOptions ReadParameters(ImGearFormatParameters param)
       {
           ManagedSettings output = new ImGearJPEG2K.ManagedSettings();
 
@@ -88,10 +88,10 @@ namespace ImageGear.Formats.JPEG2K
       {
           // The license check must come before the handler is created; an unlicensed call raises
           // FUNCTION_NOT_LICENSED and nothing is returned.
-          ImGearLicense.C(Grades.OY.IMagingGear, 10);
-          bool isLicensed = ImGearLicense.H();
+          ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.JPEG2K, 10);
+          bool isLicensed = ImGearLicense.IsLicensed();
           if (!isLicensed)
-              ImGearException.ThrowError(ImGearErrorCodes.FUNCTION_NOT_LICENSED, Grades.IMC.B(740));
+              ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, Grades.IMC.B(740));
           return Grades.LKC.IMB();
       }  //  CreateJP2Format
 
@@ -103,9 +103,9 @@ namespace ImageGear.Formats.JPEG2K
       // JPX
       public static IImGearFormat CreateJPXFormat(string libraryPath)
       {
-          ImGearLicense.C(Grades.OY.IMagingGear, 10); bool isLicensed = ImGearLicense.H();
+          ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.JPEG2K, 10); bool isLicensed = ImGearLicense.IsLicensed();
           if (!isLicensed)
-              ImGearException.ThrowError(ImGearErrorCodes.FUNCTION_NOT_LICENSED, Grades.IMC.B(740));
+              ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, Grades.IMC.B(740));
           return Grades.EKC.IMB();
       }  //  CreateJPXFormat
 
@@ -126,9 +126,9 @@ namespace ImageGear.Formats.JPEG2K
                           ImGearMetadataTree tNode = (ImGearMetadataTree)node;
 						
                           ImGearMetadataLeaf uuidLeaf = tNode.Children.LookUpLeaf(dataTag);
-                          // Only a BYTE leaf holding a byte array qualifies as a UUID; any other
+                          // Only a UINT8 leaf holding a byte array qualifies as a UUID; any other
                           // type or a null payload leaves the box untouched.
-                          if (uuidLeaf != null && uuidLeaf.Data != null && (uuidLeaf.NativeType as ImGearNativeDataTypes?) == ImGearNativeDataTypes.BYTE && uuidLeaf.Data as byte[] != null)
+                          if (uuidLeaf != null && uuidLeaf.Data != null && (uuidLeaf.NativeType as ImGearNativeDataTypes?) == ImGearNativeDataTypes.UINT8 && uuidLeaf.Data as byte[] != null)
                           {
                               // The UUID must be exactly 16 bytes, so the loop below can index
                               // both arrays from 0 to 15 without a bounds check.
@@ -149,9 +149,9 @@ namespace ImageGear.Formats.JPEG2K
                                   if (isXMP == true)
                                   {
                                       ImGearMetadataLeaf xmpLeaf = tNode.Children.LookUpLeaf(xmpTag);
-                                      // The XMP payload must be an UNDEFINED leaf holding a byte
+                                      // The XMP payload must be a RAW_DATA leaf holding a byte
                                       // array; anything else is skipped without a warning.
-                                      if (xmpLeaf != null && xmpLeaf.Data != null && (xmpLeaf.NativeType as ImGearNativeDataTypes?) == ImGearNativeDataTypes.UNDEFINED && xmpLeaf.Data as byte[] != null)
+                                      if (xmpLeaf != null && xmpLeaf.Data != null && (xmpLeaf.NativeType as ImGearNativeDataTypes?) == ImGearNativeDataTypes.RAW_DATA && xmpLeaf.Data as byte[] != null)
                                       {
                                           byte[] xmpData = (byte[])xmpLeaf.Data;
                                           try
@@ -189,7 +189,7 @@ namespace ImageGear.Formats.JPEG2K
                                           {
                                               // Any parse exception becomes a warning, so corrupt
                                               // XMP never stops the image from loading.
-                                              ImGearWarning.D(ImGearErrorCodes.PARSE_XMP_METADATA_CORRUPTED, Grades.IMC.B(787));
+                                              ImGearWarning.Warning(ImGearErrorCodes.PARSE_XMP_METADATA_CORRUPTED, Grades.IMC.B(787));
                                           }
                                       }
                                   }
@@ -204,7 +204,7 @@ namespace ImageGear.Formats.JPEG2K
      
      
         
-      static byte[] GetSubTree(ImGearMetadataTree tree, ImGearRasterPage page, Grades.RM writingFlags, ImGearFormats format)
+      static byte[] GetSubTree(ImGearMetadataTree tree, ImGearRasterPage page, Codecs.ConversionResult writingFlags, ImGearFormats format)
       {
           // These steps run in this order against the page's metadata before the tree is turned
           // into bytes.
@@ -221,7 +221,7 @@ namespace ImageGear.Formats.JPEG2K
       // in the page metadata gets its data rebuilt and stored as an XMP leaf.
       // The original child is returned so that it can be restored afterwards.
       //
-      internal static ImGearMetadataNode ExchangeMetadataChild(ImGearRasterPage page, Grades.RM writingFlags, int uuidTag, int dataTag, int xmpTag, ImGearMetadataFormats format, ImGearFormats imFormat, int xmpSiblingTag)
+      internal static ImGearMetadataNode ExchangeMetadataChild(ImGearRasterPage page, Codecs.ConversionResult writingFlags, int uuidTag, int dataTag, int xmpTag, ImGearMetadataFormats format, ImGearFormats imFormat, int xmpSiblingTag)
       {
           // The caller must keep this node and pass it to RestoreMetadataChild after writing,
           // because the page's child is replaced below.
@@ -244,7 +244,7 @@ namespace ImageGear.Formats.JPEG2K
               if (xmpTree != null)
               {
                   byte[] write_data = GetSubTree(xmpTree, page, writingFlags, imFormat);
-                  ImGearMetadataLeaf xmpLeaf = new ImGearMetadataLeaf(format, xmpSiblingTag, write_data, ImGearNativeDataTypes.UNDEFINED, false);
+                  ImGearMetadataLeaf xmpLeaf = new ImGearMetadataLeaf(format, xmpSiblingTag, write_data, ImGearNativeDataTypes.RAW_DATA, false);
 
                   // The parent is cast to a tree without a check, so the XMP tree found must sit
                   // under a tree node.
@@ -266,12 +266,12 @@ namespace ImageGear.Formats.JPEG2K
                   // page's metadata.
                   xmpTree = (ImGearMetadataTree)xmpTree.Clone();
                   byte[] write_data = GetSubTree(xmpTree, page, writingFlags, imFormat);
-                  ImGearMetadataLeaf xmpLeaf = new ImGearMetadataLeaf(format, xmpSiblingTag, write_data, ImGearNativeDataTypes.UNDEFINED, false);
+                  ImGearMetadataLeaf xmpLeaf = new ImGearMetadataLeaf(format, xmpSiblingTag, write_data, ImGearNativeDataTypes.RAW_DATA, false);
 
                   ImGearMetadataTree tree = new ImGearMetadataTree(format, uuidTag);
                   // The UUID leaf is added before the XMP leaf, the same order ReplaceXmpLeaf
                   // searches by tag when the file is read back.
-                  ImGearMetadataLeaf uuidLeaf = new ImGearMetadataLeaf(format, dataTag, Grades.UWB.H, ImGearNativeDataTypes.BYTE, false);
+                  ImGearMetadataLeaf uuidLeaf = new ImGearMetadataLeaf(format, dataTag, Grades.UWB.H, ImGearNativeDataTypes.UINT8, false);
 
                   int pos = tree.Children.Add(uuidLeaf);
                   int xPos = tree.Children.Add(xmpLeaf);
@@ -308,7 +308,7 @@ namespace ImageGear.Formats.JPEG2K
       /// <summary>
       /// Holds the parameter values read by ReadParameters and is the source for NativeSettings.
       /// </summary>
-      internal class ManagedSettings : Grades.TZ
+      internal class ManagedSettings : Codecs.FormatOptions
       {
         public int LevelCount;
         public ImGearJPEG2KModes EncodingMode;
