@@ -363,6 +363,11 @@ namespace GalraNo.Data
                 return cmd.ExecuteNonQuery();
         }
 
+        public int ExecuteNonQuery(CommandSql command)
+        {
+            return ExecuteNonQuery(command.CommandText, command.ParameterCollection.ToArray());
+        }
+
         public int ExecuteStoredProcedure(string procedureName, params SmartParam[] parameters)
         {
             using (DBCommand cmd = CreateDBCommand(procedureName, parameters))

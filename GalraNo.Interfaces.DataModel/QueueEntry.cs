@@ -12,7 +12,14 @@ namespace GalraNo.Interfaces.DataModel
         {
         }
 
-        public Guid QueueID { get { return innerDR["queue_id"].GetSysGuid(); } }
+        /// <summary>An entry of a row its collection has loaded.</summary>
+        public QueueEntry(AgentInfo agentInfo, QueueEntryCollection collection, SmartRow row)
+            : base(agentInfo, row)
+        {
+        }
+
+        public Guid QueueID { get { return innerDR["queue_id"].GetSysGuid(); } set { SetProperty(innerDR, "queue_id", value); } }
+        public Guid EncounterID { get { return innerDR["enc_id"].GetSysGuid(); } set { SetProperty(innerDR, "enc_id", value); } }
         public string EnterpriseID { get { return innerDR["enterprise_id"].GetString(); } set { SetProperty(innerDR, "enterprise_id", value); } }
         public string PracticeID { get { return innerDR["practice_id"].GetString(); } set { SetProperty(innerDR, "practice_id", value); } }
         public Guid PersonID { get { return innerDR["person_id"].GetSysGuid(); } set { SetProperty(innerDR, "person_id", value); } }
@@ -30,6 +37,12 @@ namespace GalraNo.Interfaces.DataModel
         public string Type { get { return innerDR["type"].GetString(); } set { SetProperty(innerDR, "type", value); } }
         public string State { get { return innerDR["state"].GetString(); } set { SetProperty(innerDR, "state", value); } }
         public string InternalMsg { get { return innerDR["internal_msg"].GetString(); } set { SetProperty(innerDR, "internal_msg", value); } }
+        // The request parameters and the recipient's enterprise of a document request; no source names their
+        // columns, which are named here after the properties.
+        public string Parameters { get { return innerDR["parameters"].GetString(); } set { SetProperty(innerDR, "parameters", value); } }
+        public string RecepEnterpriceId { get { return innerDR["recipient_enterprise_id"].GetString(); } set { SetProperty(innerDR, "recipient_enterprise_id", value); } }
+        public DateTime CreateTimeStamp { get { return innerDR["create_timestamp"].GetDateTime(); } set { SetProperty(innerDR, "create_timestamp", value); } }
+        public DateTime ModifyTimeStamp { get { return innerDR["modify_timestamp"].GetDateTime(); } set { SetProperty(innerDR, "modify_timestamp", value); } }
     }
 
     /// <summary>New entries of the interface queue, written to intrf_queue by Commit.</summary>

@@ -1,3 +1,3 @@
-// The Rosetta engine's data-model namespace, which the agent enum's file imports and takes nothing from;
-// the engine itself (GalraNo.Interfaces.DataModel) is not built yet. An internal marker lets the using resolve.
-namespace GalraNo.Interfaces.DataModel { internal static class NamespaceMarker { } }
+// Namespaces that the agents' files import and take nothing from: an internal marker lets each using resolve.
+namespace GalraNo.Interfaces.XAgent { internal static class NamespaceMarker { } }
+namespace GalraNo.Data.Databases.Generic { internal static class NamespaceMarker { } }

@@ -42,6 +42,17 @@ namespace GalraNo.Interfaces.TransportLayer
         void Stop();
     }
 
+    /// <summary>A file sent with a message (its file name and content).</summary>
+    public class HttpAttachment
+    {
+    }
+
+    /// <summary>A transport that sends a message with attachments and answers with the response.</summary>
+    public interface ITransportWithAttachment : ITransportProvider
+    {
+        string Send(string message, List<HttpAttachment> attachments);
+    }
+
     public class MessageParsedEventArgs
     {
     }

@@ -30,7 +30,10 @@ namespace GalraNo.Interfaces.RosettaMgr.IDOptions
 
         // Values the gateway names that no source gives; only their uniqueness matters.
         LocalId = PersonID + 1,
-        ProviderId = PersonID + 2
+        ProviderId = PersonID + 2,
+        // The patient's identifier of the interface agents' defaults (PID3); no source gives its value, only
+        // its uniqueness matters.
+        Patient = PersonID + 3
     }
 
     /// <summary>
@@ -112,6 +115,13 @@ namespace GalraNo.Interfaces.RosettaMgr.IDOptions
         public IDCollection(string serialized)
         {
             Load(serialized);
+        }
+
+        /// <summary>Reads the IDSettings option of a running agent's options; a missing option gives an empty collection.</summary>
+        public IDCollection(AgentOptions options)
+        {
+            object value = options.OptionExist(OptionName) ? options[OptionName] : null;
+            Load(value == null ? null : value.ToString());
         }
 
         /// <summary>Reads the agent's IDSettings property; Update writes the collection back to it.</summary>

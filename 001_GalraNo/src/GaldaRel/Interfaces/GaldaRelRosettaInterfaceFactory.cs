@@ -156,7 +156,8 @@ namespace GalraNo.GaldaRel.Interfaces
          string sourceFolder = Path.GetDirectoryName(executableFileName);
          if (appendFinalDirSep) sourceFolder += Path.DirectorySeparatorChar;
 
-         sourceFolder = Regex.Replace(sourceFolder, @"file:\\", "", RegexOptions.IgnoreCase);
+         // "file:\C:\dir\" on Windows, "file:/dir/" under Mono: the scheme goes, a Unix path keeps its root.
+         sourceFolder = Regex.Replace(sourceFolder, @"file:\\|file:(?=/)", "", RegexOptions.IgnoreCase);
 
          return sourceFolder;
       }

@@ -146,7 +146,8 @@ namespace GalraNo.GaldaRel.Interfaces
                 folder = folder + Path.DirectorySeparatorChar;
             }
 
-            folder = Regex.Replace(folder, "file:\\\\", "", RegexOptions.IgnoreCase);
+            // "file:\C:\dir\" on Windows, "file:/dir/" under Mono: the scheme goes, a Unix path keeps its root.
+            folder = Regex.Replace(folder, "file:\\\\|file:(?=/)", "", RegexOptions.IgnoreCase);
 
             return folder;
         }

@@ -11,7 +11,7 @@ using GalraNo.Core.Configuration;
 using System.Reflection;
 
 using GalraNo.Data;
-using GalraNo.Data.DBCommand;
+using static GalraNo.Data.DBCommand;
 
 using GalraNo.Interfaces.Common;
 using GalraNo.Interfaces.DataModel;
@@ -217,13 +217,13 @@ namespace GalraNo.GaldaRel.Interfaces
 							// Anything but "Y" (case and surrounding spaces ignored) closes the
 							// entry as FINAL, keeping the procedure's message as the comment when
 							// one is returned.
-							if (po_is_exportable.Value.GetString().Trim().ToUpper() != "Y")
+							if (((NGValue)po_is_exportable.Value).GetString().Trim().ToUpper() != "Y")
 							{
                                 queueEntry.State = QueueEntryState.State.FINAL.ToString();
 
-								if (!po_msg.Value.IsNullOrEmpty)
+								if (!((NGValue)po_msg.Value).IsNullOrEmpty)
                                 {
-                                    queueEntry.Comments = po_msg.Value.GetString();
+                                    queueEntry.Comments = ((NGValue)po_msg.Value).GetString();
                                 }
 
                                 continue;
@@ -295,7 +295,7 @@ namespace GalraNo.GaldaRel.Interfaces
                                                             AND IQ.ent_id = @EntId AND IQ.practice_id = @PractId AND IQ.enc_id = @EncId";
 								CommandSql sqlQry = new CommandSql(qryStr);
 								sqlQry.ParameterCollection.Add(new ParameterSql("@DocId", docIdStr, DbDataTypes.CHAR));
-								sqlQry.ParameterCollection.Add(new ParameterSql("@CreateUser", m_AgentInfo.UserName, DbDataTypes.VAR));
+								sqlQry.ParameterCollection.Add(new ParameterSql("@CreateUser", m_ImportAgent.UserID, DbDataTypes.VAR));
 								sqlQry.ParameterCollection.Add(new ParameterSql("@CreateProg", GaldaRelConstants.PHR, DbDataTypes.VAR));
                                 sqlQry.ParameterCollection.Add(new ParameterSql("@RecepEnterpriseId", queueEntry.RecepEnterpriceId, DbDataTypes.VAR));
 								sqlQry.ParameterCollection.Add(new ParameterSql("@UnitID", unitId, DbDataTypes.CHAR));
@@ -458,7 +458,7 @@ ORDER  BY iq.create_timestamp"; //this must be the last in the query
         /// <returns></returns>
         private string GetQueueIds(string agentName, DatabaseClient db, bool useAgentTypeFilter)
         {
-            int maxCount = base.agentInfo.Options["Max_Export_Records_Per_Cycle"].GetInt32();
+            int maxCount = ((NGValue)base.agentInfo.Options["Max_Export_Records_Per_Cycle"]).GetInt32();
             StringBuilder bldr = new StringBuilder();
             StringBuilder sbIds = new StringBuilder();
 
@@ -492,7 +492,7 @@ ORDER  BY iq.create_timestamp"; //this must be the last in the query
                 // gives 2700.
                 int timeOut =
                     int.Parse(
-                        (base.agentInfo.Options["Ack_Time_Out"].Value ?? 45).ToString()
+                        (((NGValue)base.agentInfo.Options["Ack_Time_Out"]).Value ?? 45).ToString()
                         ) * 60;
                 bldr.Append(" DATEDIFF ( ss , create_timestamp , getdate() ) >  @timeOut AND ");
                 //set parameter

@@ -91,5 +91,7 @@ namespace GalraNo.GaldaRel.Interop
         /// unchanged.
         /// </summary>
         GaldaRel = 5,
+        // The name the NextMD half of the part gives the same source.
+        NextMD = GaldaRel,
     }
 }

@@ -18,7 +18,7 @@ namespace GalraNo.NextMD.Interfaces
     /// Acts as both the business-logic layer and the transport for a PHR request, so a document
     /// request can be queued, processed and answered within one call.
     /// </summary>
-    internal class PHRAgentProxyBase : NextMDIMHInterfaceAgentBase, IBusinessLogicLayer, ITransportWithAttachment
+    internal class PHRAgentProxyBase : NextMDIMHInterfaceAgentBase, IBusinessLogicLayer, IQueueEntryNotifier, ITransportWithAttachment
     {
 
         protected IBusinessLogicLayer bl;
@@ -131,8 +131,8 @@ namespace GalraNo.NextMD.Interfaces
             _queueEntry.QueueID = string.IsNullOrEmpty(queueId) ? Guid.NewGuid() : new Guid(queueId);
             _queueEntry.State = QueueEntryState.State.Pending.ToString();
             _queueEntry.Type = purpose.ToString();
-            _queueEntry.PracticeID = m_ImportAgent.Options["Practice_Id"].GetString();
-            _queueEntry.EnterpriseID = m_ImportAgent.Options["Enterprise_Id"].GetString();
+            _queueEntry.PracticeID = ((NGValue)m_ImportAgent.Options["Practice_Id"]).GetString();
+            _queueEntry.EnterpriseID = ((NGValue)m_ImportAgent.Options["Enterprise_Id"]).GetString();
             _queueEntry.AgentName = m_ImportAgent.Name;
             _queueEntry.AgentType = m_ImportAgent.Type;
             // personId must be a Guid string; null or a bad format throws before anything is
@@ -140,7 +140,7 @@ namespace GalraNo.NextMD.Interfaces
             _queueEntry.PersonID = new Guid(personId);
             _queueEntry.Parameters = requestParam;
 
-            _queueEntry.CreatedBy = m_ImportAgent.UserID;
+            _queueEntry.CreatedBy = ((NGValue)m_ImportAgent.Options["Interface_User_Id"]).GetInt32();
             _queueEntry.ModifiedBy = _queueEntry.CreatedBy;
             _queueEntry.CreateTimeStamp = DateTime.Now;
             _queueEntry.ModifyTimeStamp = _queueEntry.CreateTimeStamp;
@@ -223,7 +223,7 @@ namespace GalraNo.NextMD.Interfaces
                 if (null != m_ImportAgent)
                 {
                     // The agent's log writer is disposed before the agent itself.
-                    m_ImportAgent.LogWriter.Dispose();
+                    ((IDisposable)m_ImportAgent.LogWriter).Dispose();
                     m_ImportAgent.Dispose();
                 }
 

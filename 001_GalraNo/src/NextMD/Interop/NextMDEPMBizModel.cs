@@ -45,7 +45,9 @@ namespace GalraNo.NextMD.Interop
             // The wrapped model's SourceApp is set to NextMD directly, because the SourceApp
             // property of this class ignores writes and always reports NextMD.
             PropertyInfo bus_PropInfo = m_Type.GetProperty("SourceApp");
-            bus_PropInfo.SetValue(m_Instance, BizModelSourceApps.NextMD, null);
+            // Given as the property's own enum type (its value 5 is the model's NextMD source): Mono's reflection
+            // does not convert one enum type into another.
+            bus_PropInfo.SetValue(m_Instance, Enum.ToObject(bus_PropInfo.PropertyType, BizModelSourceApps.NextMD), null);
         }
 
         ~NextMDEPMBizModel()
