@@ -1,5 +1,5 @@
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using ImageGear.Formats;
 using ImageGear.Core;
 using ImageGear.Formats.Common;
@@ -8,14 +8,14 @@ namespace ImageFormats
 {
     internal partial class CalCodec : RasterFormatBase
     {
-        public CalCodec() { p(); }
+        public CalCodec() { RegisterFormat(); }
 
         /// <summary>
         /// A CALS file holds exactly one page, so 1 is returned without reading the stream.
         /// </summary>
-        public override int GetPageCount(ImageStream stream, FormatOptions frmtOptions) { return 1; }
+        public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions) { return 1; }
 
-        public override void DecodePixels(ImageGear.Core.ImGearRasterPage page, ImageStream stream, FormatHeader header)
+        public override void DecodePixels(ImageGear.Core.ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
         {
             CalHeader ilheader = (CalHeader)header;
 
@@ -59,7 +59,7 @@ namespace ImageFormats
             return ret;
         }
 
-        public override FormatHeader DecodeHeader(ImageStream stream, int pageNum, bool readMetaData, FormatOptions frmtOptions)
+        public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
             CalHeader header = new CalHeader();
 
@@ -71,7 +71,7 @@ namespace ImageFormats
             header.fh.Width = header.fh.Height = 0;
             header.fh.Res.XDenominator = header.fh.Res.YDenominator = 1;
             header.fh.Res.XNumerator = header.fh.Res.YNumerator = 0;
-            header.fh.Res.Units = ImGearResolutionUnits.Centimeter;
+            header.fh.Res.Units = ImGearResolutionUnits.CENTIMETERS;
 
             // Every field starts out null, so the checks below can tell an absent record from one
             // that was present.
@@ -145,7 +145,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagSourceDocumentID,
                             hblock.SourceDocId,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.DestDocId != null)
@@ -154,7 +154,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagDestinationDocumentID,
                             hblock.DestDocId,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.TextFileId != null)
@@ -163,7 +163,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagTextFileID,
                             hblock.TextFileId,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.FigureId != null)
@@ -172,7 +172,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagFigureID,
                             hblock.FigureId,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.SourceGraph != null)
@@ -181,7 +181,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagSourceGraphic,
                             hblock.SourceGraph,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.DocClass != null)
@@ -190,7 +190,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagDocumentClass,
                             hblock.DocClass,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.RasterType != null)
@@ -199,7 +199,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagRasterType,
                             hblock.RasterType,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.Orientation != null)
@@ -208,7 +208,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagRasterOrientation,
                             hblock.Orientation,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.PelCount != null)
@@ -217,7 +217,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagRasterPelCount,
                             hblock.PelCount,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.Density != null)
@@ -226,7 +226,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagRasterDensity,
                             hblock.Density,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
 
                 if (hblock.Notes != null)
@@ -235,7 +235,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagNotes,
                             hblock.Notes,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
                 if (hblock.SpecVersion != null)
                     header.Metadata.Children.Add(
@@ -243,7 +243,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagSpecificationVersion,
                             hblock.SpecVersion,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
                 if (hblock.fosipubid != null)
                     header.Metadata.Children.Add(
@@ -251,7 +251,7 @@ namespace ImageFormats
                             ImGearMetadataFormats.Bin,
                             (int)ImGearCALTagIDs.CALTagFOSIPublicationId,
                             hblock.fosipubid,
-                            ImGearNativeDataTypes.Char,
+                            ImGearNativeDataTypes.STRING,
                             false));
             }
 
@@ -327,25 +327,25 @@ namespace ImageFormats
             return header;
         }
 
-        public override SavingParams PrepareSavingParams(ImageGear.Core.ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+        public override ConversionResult PrepareSavingParams(ImageGear.Core.ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
             System.Collections.ArrayList cs = new System.Collections.ArrayList();
 
             // Saving always uses a single 1-bit intensity channel. The compression argument is not
             // consulted when building the colour space list.
-            cs.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.I, 1, 0, null));
+            cs.Add(new PixelFormat(ImGearColorSpaceIDs.I, 1, 0, null));
 
-            SavingParams savingParams = SavingParamsBuilder.Prepare(page, cs, saveOptions, allocateBuffers);
+            ConversionResult savingParams = SavingParamsBuilder.Prepare(page, cs, saveOptions, allocateBuffers);
             return savingParams;
         }
 
-        public override bool CanBeDetected(ImageStream stream)
+        public override bool CanBeDetected(EndianStream stream)
         {
             // Detection needs 256 bytes, yet it looks only at the first record's leading keyword.
             // A file is accepted when it starts with srcsys:, srcdocid: or specversion:.
             if (!stream.CheckLength(256)) return false;
             // The byte order is set to MSB at detection time, before the stream is read.
-            stream.SetByteOrder(IGByteOrder.MSB);
+            stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
             byte[] buffer = stream.Read(256);
             if (CmpBytes(buffer, AsciiConverter.StringToASCII("srcsys:")))
                 return true;
@@ -356,18 +356,18 @@ namespace ImageFormats
             return false;
         }
 
-        public override FormatOptions GetOptions()
+        public override Codecs.FormatOptions GetOptions()
         {
             return new CalOptions();
         }
 
-        public override ImageGear.Core.ImGearRasterPage CreatePage(FormatHeader header)
+        public override ImageGear.Core.ImGearRasterPage CreatePage(FormatInfoBase header)
         {
             CalHeader ilheader = (CalHeader)header;
 
             int[] samples = new int[1] { 1 };
             ImageGear.Core.ImGearRasterPage newPage = new ImageGear.Core.ImGearRasterPage(ilheader.fh.Width, ilheader.fh.Height,
-                                                        new ImageGear.Core.ImGearColorSpace(ImageGear.Core.ImGearColorSpaceIDs.BlackIsZero),
+                                                        new ImageGear.Core.ImGearColorSpace(ImageGear.Core.ImGearColorSpaceIDs.Grayscale),
                                                         samples, false);
             newPage.DIB.ImageResolution = ilheader.fh.Res;
 
@@ -419,13 +419,13 @@ namespace ImageFormats
     		new TagId2Name(ImGearCALTagIDs.CALTagSpecificationVersion, SPEC_VERSION_HEADER),
     		new TagId2Name(ImGearCALTagIDs.CALTagFOSIPublicationId, FOSI_PUBKLAR_ID_HEADER)
         };
-        public class CalHeader : FormatHeader
+        public class CalHeader : FormatInfoBase
         {
             /// <summary>
             /// CALS pixel data is always CCITT Group 4.
             /// </summary>
             public override ImageGear.Formats.ImGearCompressions CommonCompression { get { return ImageGear.Formats.ImGearCompressions.CCITT_G4; } }
         }
-        public class CalOptions : FormatOptions { }
+        public class CalOptions : Codecs.FormatOptions { }
     }
 }

@@ -4,16 +4,16 @@ using ImageGear.Formats;
 
 namespace ImageFormats
 {
-  internal partial class FaxCodec : c.RasterFormatBase
+  internal partial class FaxCodec : RasterFormatBase
   {
-    public FaxCodec() => this.p();
+    public FaxCodec() => this.RegisterFormat();
 
-    public override int GetPageCount(b.ImageStream stream, c.FormatOptions frmtOptions) => 1;
+    public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions) => 1;
 
     public override void DecodePixels(
       ImGearRasterPage page,
-      b.ImageStream stream,
-      c.FormatHeader header)
+      EndianStream stream,
+      FormatInfoBase header)
     {
       FaxCodec.FaxHeader faxHeader = (FaxCodec.FaxHeader) header;
       int igHorzRes = (int) faxHeader.fh.Format == 0 ? 2 : ((int) faxHeader.fh.Format == 2 ? 2 : 1);
@@ -26,7 +26,7 @@ namespace ImageFormats
     }
 
     public override ImGearRasterPage CreatePage(
-      c.FormatHeader header)
+      FormatInfoBase header)
     {
       FaxCodec.FaxHeader faxHeader = (FaxCodec.FaxHeader) header;
       int[] channelDepths = new int[1]{ 1 };
@@ -39,13 +39,13 @@ namespace ImageFormats
       return page;
     }
 
-    public override c.FormatHeader DecodeHeader(
-      b.ImageStream stream,
+    public override FormatInfoBase DecodeHeader(
+      EndianStream stream,
       int pageNum,
       bool readMetaData,
-      c.FormatOptions frmtOptions)
+      Codecs.FormatOptions frmtOptions)
     {
-      stream.a(IGByteOrder.IG_BYTE_ORDER_MOT);
+      stream.a(IGByteOrder.BIG_ENDIAN);
       FaxCodec.FaxHeader faxHeader = new FaxCodec.FaxHeader();
       faxHeader.fh.FileID = stream.a();
       faxHeader.fh.Yorg = stream.a();
@@ -71,38 +71,38 @@ namespace ImageFormats
       if (readMetaData)
       {
         faxHeader.a(new ImGearMetadataTree(ImGearMetadataFormats.FMT_ZSIG, 33));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1104, (object) faxHeader.fh.BitsPerPixel, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1114, (object) faxHeader.fh.BlockLen, (object) ImGearNativeDataTypes.UNSIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1106, (object) faxHeader.fh.Format, (object) ImGearNativeDataTypes.UNSIGNED_SHORT, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1105, (object) faxHeader.fh.Comp, (object) ImGearNativeDataTypes.UNSIGNED_SHORT, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1107, (object) faxHeader.fh.CompVers, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1111, (object) faxHeader.fh.DispMethod, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1110, (object) faxHeader.fh.BlockType, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1115, (object) global::b.AsciiConverter.a(faxHeader.fh.String.Length, faxHeader.fh.String, 0), (object) ImGearNativeDataTypes.BINARY, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1109, (object) faxHeader.fh.Xaxis, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1108, (object) faxHeader.fh.Yaxis, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1101, (object) faxHeader.fh.Xorg, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1100, (object) faxHeader.fh.Yorg, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1113, (object) faxHeader.fh.YSep, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
-        ((c.FormatHeader) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1112, (object) faxHeader.fh.XSep, (object) ImGearNativeDataTypes.SIGNED_LONG, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1104, (object) faxHeader.fh.BitsPerPixel, (object) ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1114, (object) faxHeader.fh.BlockLen, (object) ImGearNativeDataTypes.UINT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1106, (object) faxHeader.fh.Format, (object) ImGearNativeDataTypes.UINT16, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1105, (object) faxHeader.fh.Comp, (object) ImGearNativeDataTypes.UINT16, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1107, (object) faxHeader.fh.CompVers, (object) ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1111, (object) faxHeader.fh.DispMethod, (object) ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1110, (object) faxHeader.fh.BlockType, (object) ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1115, (object) global::b.AsciiConverter.a(faxHeader.fh.String.Length, faxHeader.fh.String, 0), (object) ImGearNativeDataTypes.RAW_DATA, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1109, (object) faxHeader.fh.Xaxis, (object) ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1108, (object) faxHeader.fh.Yaxis, (object) ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1101, (object) faxHeader.fh.Xorg, (object) ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1100, (object) faxHeader.fh.Yorg, (object) ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1113, (object) faxHeader.fh.YSep, (object) ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1112, (object) faxHeader.fh.XSep, (object) ImGearNativeDataTypes.INT32, false));
       }
-      return (c.FormatHeader) faxHeader;
+      return (FormatInfoBase) faxHeader;
     }
 
-    public override c.SavingParams PrepareSavingParams(
+    public override ConversionResult PrepareSavingParams(
       ImGearRasterPage page,
-      c.FormatOptions frmtOptions,
+      Codecs.FormatOptions frmtOptions,
       ImGearCompressions compression,
       ImGearSaveOptions saveOptions,
       bool allocateBuffers)
     {
       ArrayList additionalConversionRules = new ArrayList();
-      additionalConversionRules.Add((object) new c.ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB, 1, 0, (object) null));
-      c.SavingParams savingParams = global::c.SavingParamsBuilder.a((ImGearPage) page, additionalConversionRules, saveOptions, allocateBuffers);
+      additionalConversionRules.Add((object) new PixelFormat(ImGearColorSpaceIDs.RGB, 1, 0, (object) null));
+      ConversionResult savingParams = global::c.SavingParamsBuilder.a((ImGearPage) page, additionalConversionRules, saveOptions, allocateBuffers);
       return savingParams;
     }
 
-    public override bool CanBeDetected(b.ImageStream stream)
+    public override bool CanBeDetected(EndianStream stream)
     {
       if (!stream.CheckLength(2L))
         return false;
@@ -110,29 +110,29 @@ namespace ImageFormats
       return (int) signature[0] == 220 && (int) signature[1] == 220;
     }
 
-    public override c.FormatOptions GetOptions()
+    public override Codecs.FormatOptions GetOptions()
     {
       FaxCodec.FaxOptions options = new FaxCodec.FaxOptions();
-      return (c.FormatOptions) options;
+      return (Codecs.FormatOptions) options;
     }
 
     public override void WritePage(
       ImGearRasterPage page,
-      b.ImageStream stream,
+      EndianStream stream,
       int pageNum,
       ImGearCompressions compression,
       ImGearSavingModes saveMode,
       ImGearSaveOptions saveOptions,
-      c.FormatOptions frmtOptions)
+      Codecs.FormatOptions frmtOptions)
     {
     }
 
-    public partial class FaxHeader : c.FormatHeader
+    public partial class FaxHeader : FormatInfoBase
     {
-      public override ImGearCompressions CommonCompression => (int) this.fh.Format == 2 ? ImGearCompressions.GROUP_31DFAX : ImGearCompressions.GROUP_4FAX;
+      public override ImGearCompressions CommonCompression => (int) this.fh.Format == 2 ? ImGearCompressions.CCITT_G3 : ImGearCompressions.CCITT_G4;
     }
 
-    public class FaxOptions : c.FormatOptions
+    public class FaxOptions : Codecs.FormatOptions
     {
     }
   }

@@ -3,8 +3,8 @@ using System.IO;
 using System.Collections;
 
 using ImageGear.Core;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using ImageGear.Formats;
 
 namespace ImageFormats
@@ -13,15 +13,15 @@ namespace ImageFormats
 	{
 		public FaxFormat()
 		{
-			p();
+			RegisterFormat();
 		}
 
-		public override int GetPageCount(ImageStream stream, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
 		{
 			return 1;
 		}
 
-		public override void DecodePixels(ImGearRasterPage page, ImageStream stream, __n4e07408562bedb8b60ce05c1 header)
+		public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
 		{
 			FaxHeader File = (FaxHeader)header;
 			ImGearDIB Dib = page.DIB;
@@ -64,9 +64,9 @@ namespace ImageFormats
 			}
 		}
 
-		public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ImageStream stream, int pageNum, bool readMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
 		{
-			stream.a(IGByteOrder.LittleEndian);
+			stream.a(IGByteOrder.LITTLE_ENDIAN);
 			FaxHeader hdr = new FaxHeader();
 			hdr.fh.Id = stream.b9();
 			hdr.fh.FileType = stream.a();
@@ -89,27 +89,27 @@ namespace ImageFormats
 			if (readMetaData)
 			{
 				hdr.a(new ImGearMetadataTree( ImGearMetadataFormats.BW, (int)ImGearMetadataFormats.BW));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_MGLSIG_TAG_ID, (object)hdr.fh.FileType, ImGearNativeDataTypes.Byte, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_FORMAT_TAG_ID, (object)hdr.fh.Format, ImGearNativeDataTypes.SByte, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_HEIGHT_TAG_ID, (object)hdr.fh.Height, ImGearNativeDataTypes.SShort, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_WIDTH_TAG_ID, (object)hdr.fh.Width, ImGearNativeDataTypes.SShort, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_RES_TAG_ID, (object)hdr.fh.Res, ImGearNativeDataTypes.Byte, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBIT_TAG_ID, (object)hdr.fh.SwapBits, ImGearNativeDataTypes.SByte, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBYTE_TAG_ID, (object)hdr.fh.SwapByte, ImGearNativeDataTypes.SByte, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_INVERT_TAG_ID, (object)hdr.fh.Invert, ImGearNativeDataTypes.SByte, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_MGLSIG_TAG_ID, (object)hdr.fh.FileType, ImGearNativeDataTypes.UINT8, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_FORMAT_TAG_ID, (object)hdr.fh.Format, ImGearNativeDataTypes.INT8, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_HEIGHT_TAG_ID, (object)hdr.fh.Height, ImGearNativeDataTypes.INT16, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_WIDTH_TAG_ID, (object)hdr.fh.Width, ImGearNativeDataTypes.INT16, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_RES_TAG_ID, (object)hdr.fh.Res, ImGearNativeDataTypes.UINT8, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBIT_TAG_ID, (object)hdr.fh.SwapBits, ImGearNativeDataTypes.INT8, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBYTE_TAG_ID, (object)hdr.fh.SwapByte, ImGearNativeDataTypes.INT8, false));
+				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_INVERT_TAG_ID, (object)hdr.fh.Invert, ImGearNativeDataTypes.INT8, false));
 			}
 			return hdr;
 		}
 
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, __n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			ArrayList colorSpaces = new ArrayList();
-			colorSpaces.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BW, 1, 0, null));
-			SavingParams pp = SavingParamsBuilder.a(page, colorSpaces, saveOptions, allocateBuffers);
+			colorSpaces.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
+			ConversionResult pp = SavingParamsBuilder.a(page, colorSpaces, saveOptions, allocateBuffers);
 			return pp;
 		}
 
-		public override bool CanBeDetected(ImageStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			if (!stream.CheckLength(4))
 				return false;
@@ -119,19 +119,19 @@ namespace ImageFormats
 			return false;
 		}
 
-		public override __n5feceb66ffc86f38d952786c GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			FaxOptions o = new FaxOptions();
 			return o;
 		}
 
-		public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 header)
+		public override ImGearRasterPage CreatePage(FormatInfoBase header)
 		{
 			FaxHeader Hdr = (FaxHeader)header;
 			int[] tmp = new int[1];
 			tmp[0] = 1;
-			ImGearRasterPage page = new ImGearRasterPage(Hdr.fh.Width, Hdr.fh.Height, new ImGearColorSpace(ImGearColorSpaceIDs.MONO), tmp, false);
-			ImGearResolution Res = new ImGearResolution(ImGearResolutionUnits.Inch);
+			ImGearRasterPage page = new ImGearRasterPage(Hdr.fh.Width, Hdr.fh.Height, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), tmp, false);
+			ImGearResolution Res = new ImGearResolution(ImGearResolutionUnits.INCHES);
 			Res.XNumerator = Res.YNumerator = Hdr.fh.Res;
 			Res.XDenominator = Res.YDenominator = 1;
 			page.DIB.ImageResolution = Res;
@@ -139,11 +139,11 @@ namespace ImageFormats
 			return page;
 		}
 
-		public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
 		}
 
-		public partial class FaxHeader : __n4e07408562bedb8b60ce05c1
+		public partial class FaxHeader : FormatInfoBase
 		{
 			public FaxHeader()
 				: base()
@@ -155,14 +155,14 @@ namespace ImageFormats
 				get
 				{
 					if (fh.Format == 1)
-						return ImGearCompressions.G31D;
+						return ImGearCompressions.CCITT_G3;
 					else
-						return ImGearCompressions.G4;
+						return ImGearCompressions.CCITT_G4;
 				}
 			}
 		}
 		
-		public class FaxOptions : __n5feceb66ffc86f38d952786c
+		public class FaxOptions : Codecs.FormatOptions
 		{
 			public FaxOptions()
 				: base()

@@ -2,8 +2,8 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using System;
 using System.Text;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 namespace ImageFormats
 {
@@ -15,12 +15,12 @@ namespace ImageFormats
       this.InitializeOptions();
     }
 
-    public override ImGearRasterPage CreatePage(UniversalHeader formatHeader)
+    public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
     {
       IffFormat.IffHeader header = (IffFormat.IffHeader) formatHeader;
       int[] igBitsPerPixels = (int[]) null;
       ImGearRasterPage igPage = (ImGearRasterPage) null;
-      ImGearColorSpace igColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Gray);
+      ImGearColorSpace igColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale);
       uint planes = header.Bmhd.planes;
       if (((int) header.ViewModeChunk.view_mode & 2048) > 0 && (planes == 6U || planes == 8U))
       {
@@ -31,19 +31,19 @@ namespace ImageFormats
       else if (planes == 1U)
       {
         igBitsPerPixels = new int[1]{ 1 };
-        igColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.BlackIsZero);
+        igColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale);
         header.Decoder = new IffFormat.PixelDecoder(this.DecodeBilevel);
       }
       else if (planes <= 4U)
       {
         igBitsPerPixels = new int[1]{ 4 };
-        igColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.BlackIsZero);
+        igColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale);
         header.Decoder = new IffFormat.PixelDecoder(this.DecodeNibbles);
       }
       else if (planes <= 8U)
       {
         igBitsPerPixels = new int[1]{ 8 };
-        igColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.BlackIsZero);
+        igColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale);
         header.Decoder = new IffFormat.PixelDecoder(this.DecodeIndexed8);
       }
       else if (planes <= 24U)
@@ -59,17 +59,17 @@ namespace ImageFormats
         igPage.Metadata.Child = (ImGearMetadataNode) formatHeader.GetMetadata();
       }
       else
-        ImGearException.ThrowError(ImGearErrorCodes.PageDecodingErrorWrongPageStructure, "The image has invalid bit count.");
+        ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "The image has invalid bit count.");
       return igPage;
     }
 
-    public override bool CanBeDetected(ImageStream stream)
+    public override bool CanBeDetected(EndianStream stream)
     {
       bool flag = false;
       if (!stream.CheckLength(4L))
         return flag;
       bool flag1 = true;
-      stream.SetByteOrder(IGByteOrder.BigEndian);
+      stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
       switch (stream.ReadInt32())
       {
         case 1179603533:
@@ -91,14 +91,14 @@ namespace ImageFormats
       return flag;
     }
 
-    public override UniversalHeader DecodeHeader(
-      ImageStream stream,
+    public override FormatInfoBase DecodeHeader(
+      EndianStream stream,
       int PageNum,
       bool ReadMetaData,
-      FormatOptions frmtOptions)
+      Codecs.FormatOptions frmtOptions)
     {
       int PageNum1 = PageNum;
-      stream.SetByteOrder(IGByteOrder.BigEndian);
+      stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
       IffFormat.IffHeader formatHeader = new IffFormat.IffHeader();
       switch (stream.ReadInt32())
       {
@@ -109,40 +109,40 @@ namespace ImageFormats
           formatHeader.ReadChunkList(stream, ref PageNum1);
           break;
         default:
-          ImGearException.ThrowError(ImGearErrorCodes.PageDecodingErrorWrongPageStructure, "The image has invalid header.");
+          ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "The image has invalid header.");
           break;
       }
       if ((int) formatHeader.Bmhd.wide == 0 || (int) formatHeader.Bmhd.high == 0)
-        ImGearException.ThrowError(ImGearErrorCodes.PageDecodingErrorWrongPageStructure, "Image Width or Height is 0.");
+        ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Image Width or Height is 0.");
       if (ReadMetaData)
       {
-        ((UniversalHeader) formatHeader).SetMetadata(new ImGearMetadataTree(ImGearMetadataFormats.ImGearIFFMetadataFormat, 37));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 0, (object) formatHeader.Bmhd.wide, ImGearNativeDataTypes.t_i, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 1, (object) formatHeader.Bmhd.high, ImGearNativeDataTypes.t_i, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 2, (object) formatHeader.Bmhd.xorg, ImGearNativeDataTypes.t_i, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 3, (object) formatHeader.Bmhd.yorg, ImGearNativeDataTypes.t_i, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 4, (object) formatHeader.Bmhd.planes, ImGearNativeDataTypes.t_s, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 5, (object) formatHeader.Bmhd.mask, ImGearNativeDataTypes.t_s, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 6, (object) formatHeader.Bmhd.compression, ImGearNativeDataTypes.t_s, false));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 11, (object) formatHeader.Bmhd.wTranspColor, ImGearNativeDataTypes.t_i, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 12, (object) formatHeader.Bmhd.bXAspt, ImGearNativeDataTypes.t_s, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 13, (object) formatHeader.Bmhd.bYAspt, ImGearNativeDataTypes.t_s, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 8, (object) formatHeader.Bmhd.pagew, ImGearNativeDataTypes.t_i, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 9, (object) formatHeader.Bmhd.pageh, ImGearNativeDataTypes.t_i, true));
-        ((UniversalHeader) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFFMetadataFormat, 10, (object) formatHeader.ViewModeChunk.view_mode, ImGearNativeDataTypes.t_ui, true));
+        ((FormatInfoBase) formatHeader).SetMetadata(new ImGearMetadataTree(ImGearMetadataFormats.ImGearIFF, 37));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 0, (object) formatHeader.Bmhd.wide, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 1, (object) formatHeader.Bmhd.high, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 2, (object) formatHeader.Bmhd.xorg, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 3, (object) formatHeader.Bmhd.yorg, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 4, (object) formatHeader.Bmhd.planes, ImGearNativeDataTypes.STRING, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 5, (object) formatHeader.Bmhd.mask, ImGearNativeDataTypes.STRING, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 6, (object) formatHeader.Bmhd.compression, ImGearNativeDataTypes.STRING, false));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 11, (object) formatHeader.Bmhd.wTranspColor, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 12, (object) formatHeader.Bmhd.bXAspt, ImGearNativeDataTypes.STRING, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 13, (object) formatHeader.Bmhd.bYAspt, ImGearNativeDataTypes.STRING, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 8, (object) formatHeader.Bmhd.pagew, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 9, (object) formatHeader.Bmhd.pageh, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 10, (object) formatHeader.ViewModeChunk.view_mode, ImGearNativeDataTypes.UINT32, true));
       }
-      formatHeader.Resolution.Units = ImGearResolutionUnits.Undefined;
+      formatHeader.Resolution.Units = ImGearResolutionUnits.NO_ABS;
       formatHeader.Resolution.XNumerator = (int) formatHeader.Bmhd.bXAspt;
       formatHeader.Resolution.YNumerator = (int) formatHeader.Bmhd.bYAspt;
       formatHeader.Resolution.XDenominator = formatHeader.Resolution.YDenominator = 1;
-      return (UniversalHeader) formatHeader;
+      return (FormatInfoBase) formatHeader;
     }
 
-    public override FormatOptions GetOptions() => (FormatOptions) null;
+    public override Codecs.FormatOptions GetOptions() => (Codecs.FormatOptions) null;
 
-    public override int GetPageCount(ImageStream Stream, FormatOptions FrmtOptions)
+    public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
     {
-      Stream.SetByteOrder(IGByteOrder.BigEndian);
+      Stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
       uint num = (uint) Stream.ReadInt32();
       IffFormat.IffHeader header = new IffFormat.IffHeader();
       int PageNum = (int) short.MaxValue;
@@ -155,7 +155,7 @@ namespace ImageFormats
           header.ReadChunkList(Stream, ref PageNum);
           break;
         default:
-          ImGearException.ThrowError(ImGearErrorCodes.PageDecodingErrorWrongPageStructure, "The image has invalid header.");
+          ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "The image has invalid header.");
           break;
       }
       return 32767 - PageNum;
@@ -163,18 +163,18 @@ namespace ImageFormats
 
     public override void WritePage(
       ImGearRasterPage page,
-      ImageStream stream,
+      EndianStream stream,
       int pageNum,
       ImGearCompressions compression,
       ImGearSavingModes saveMode,
       ImGearSaveOptions saveOptions,
-      FormatOptions frmtOptions)
+      Codecs.FormatOptions frmtOptions)
     {
-      using (SavingParams savingParams = this.CreateSavingParams(page, frmtOptions, compression, saveOptions))
+      using (ConversionResult savingParams = this.CreateSavingParams(page, frmtOptions, compression, saveOptions))
       {
         if (savingParams == null)
-          ImGearException.ThrowError(ImGearErrorCodes.CommonImageIncompatibleWithOutputFormat, "The image is incompatible with the output format and/or compression.", 37, (int) compression);
-        stream.SetByteOrder(IGByteOrder.BigEndian);
+          ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", 37, (int) compression);
+        stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
         long formSizePosition = 0;
         long bodySizePosition = 0;
         IffFormat.IffHeader header = new IffFormat.IffHeader(page);
@@ -182,9 +182,9 @@ namespace ImageFormats
         this.WriteImageData(header, page, stream, savingParams, compression);
         int Count = (int) ((ulong) stream.Position - (ulong) bodySizePosition - 4UL);
         header.FormSize += (uint) Count;
-        stream.Seek(formSizePosition, IGSeekOrigin.Begin);
+        stream.Seek(formSizePosition, IGSeekOrigin.BEGIN);
         stream.WriteUInt32(header.FormSize);
-        stream.Seek(bodySizePosition, IGSeekOrigin.Begin);
+        stream.Seek(bodySizePosition, IGSeekOrigin.BEGIN);
         stream.WriteInt32(Count);
       }
     }
@@ -195,7 +195,7 @@ namespace ImageFormats
 
     private static int GetStride(int width, int bitDepth) => (width * bitDepth + 31 & -32) >> 3;
 
-    private void DecodeBilevel(ImGearRasterPage page, ImageStream stream, IffFormat.IffHeader header)
+    private void DecodeBilevel(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
       BilevelDib dib = (BilevelDib) page.DIB;
       int rowBytes = (header.Bmhd.wide + 15 >> 4) * 2;
@@ -213,7 +213,7 @@ namespace ImageFormats
       }
     }
 
-    private void DecodeNibbles(ImGearRasterPage page, ImageStream stream, IffFormat.IffHeader header)
+    private void DecodeNibbles(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
       RasterDib dib = (RasterDib) page.DIB;
       int width = ((ImGearDIB) dib).Width;
@@ -263,7 +263,7 @@ namespace ImageFormats
 
     private byte GetBit(byte value, int bit, int shift) => (byte) ((int) ((byte) ((int) value & 128 >> bit)) >> 7 - bit << shift);
 
-    private void DecodeIndexed8(ImGearRasterPage page, ImageStream stream, IffFormat.IffHeader header)
+    private void DecodeIndexed8(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
       RasterDib dib = (RasterDib) page.DIB;
       int width = ((ImGearDIB) dib).Width;
@@ -298,7 +298,7 @@ namespace ImageFormats
       }
     }
 
-    private void DecodeHam(ImGearRasterPage page, ImageStream stream, IffFormat.IffHeader header)
+    private void DecodeHam(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
       RasterDib dib = (RasterDib) page.DIB;
       int width = ((ImGearDIB) dib).Width;
@@ -349,7 +349,7 @@ namespace ImageFormats
           {
             case 0:
               if (palette == null || (int) value >= palette.Length)
-                ImGearException.ThrowError(ImGearErrorCodes.PageDecodingErrorWrongPageStructure, "The image has invalid palette.");
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "The image has invalid palette.");
               buffer[outIndex] = palette[(int) value].Blue;
               ++outIndex;
               buffer[outIndex] = palette[(int) value].Green;
@@ -393,7 +393,7 @@ namespace ImageFormats
       }
     }
 
-    private void DecodeTrueColor(ImGearRasterPage page, ImageStream stream, IffFormat.IffHeader header)
+    private void DecodeTrueColor(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
       RasterDib dib = (RasterDib) page.DIB;
       int width = ((ImGearDIB) dib).Width;
@@ -666,17 +666,17 @@ namespace ImageFormats
 
     public override void DecodePixels(
       ImGearRasterPage igPage,
-      ImageStream stream,
-      UniversalHeader UniHdr)
+      EndianStream stream,
+      FormatInfoBase UniHdr)
     {
       IffFormat.IffHeader header = (IffFormat.IffHeader) UniHdr;
-      stream.Seek((long) header.BodyChunk.offset, IGSeekOrigin.Begin);
+      stream.Seek((long) header.BodyChunk.offset, IGSeekOrigin.BEGIN);
       header.Decoder(igPage, stream, header);
     }
 
-    private void WriteRows(ImageStream stream, byte[] data, int length, int rows, int rowLength, ImGearCompressions compression)
+    private void WriteRows(EndianStream stream, byte[] data, int length, int rows, int rowLength, ImGearCompressions compression)
     {
-      if (compression != ImGearCompressions.IFF_RLE)
+      if (compression != ImGearCompressions.RLE)
       {
         stream.Write(data, 0, length);
       }
@@ -908,7 +908,7 @@ namespace ImageFormats
       planeBytes[23] |= (byte) (((int) src21 & 128) >> 7);
     }
 
-    private partial class IffHeader : UniversalHeader
+    private partial class IffHeader : FormatInfoBase
     {
       public IffHeader()
       {
@@ -929,7 +929,7 @@ namespace ImageFormats
         this.Bmhd.wTranspColor = (ushort) 0;
       }
 
-      public void ParseChunks(ImageStream stream, ref int PageNum)
+      public void ParseChunks(EndianStream stream, ref int PageNum)
       {
         uint length;
         for (uint index1 = 4; index1 < this.FormSize; index1 += length + 8U)
@@ -978,10 +978,10 @@ namespace ImageFormats
                 if (PageNum == 0)
                   this.BodyChunk.offset = (uint) stream.Position;
                 --PageNum;
-                stream.Seek((long) this.BodyChunk.length, IGSeekOrigin.Current);
+                stream.Seek((long) this.BodyChunk.length, IGSeekOrigin.CURRENT);
                 if ((uint) this.BodyChunk.length % 2U == 1U)
                 {
-                  stream.Seek(1L, IGSeekOrigin.Current);
+                  stream.Seek(1L, IGSeekOrigin.CURRENT);
                   continue;
                 }
                 continue;
@@ -1011,17 +1011,17 @@ namespace ImageFormats
                 if ((int) length % 2 == 1)
                 {
                   ++length;
-                  stream.Seek(1L, IGSeekOrigin.Current);
+                  stream.Seek(1L, IGSeekOrigin.CURRENT);
                   continue;
                 }
                 continue;
               default:
                 uint chunkLength = (uint) stream.ReadInt32();
                 length = chunkLength;
-                stream.Seek((long) chunkLength, IGSeekOrigin.Current);
+                stream.Seek((long) chunkLength, IGSeekOrigin.CURRENT);
                 if ((uint) chunkLength % 2U == 1U)
                 {
-                  stream.Seek(1L, IGSeekOrigin.Current);
+                  stream.Seek(1L, IGSeekOrigin.CURRENT);
                   continue;
                 }
                 continue;
@@ -1032,7 +1032,7 @@ namespace ImageFormats
         }
       }
 
-      public void ReadForm(ImageStream stream, ref int PageNum)
+      public void ReadForm(EndianStream stream, ref int PageNum)
       {
         uint formSize = (uint) stream.ReadInt32();
         int formType = (int) stream.ReadInt32();
@@ -1042,10 +1042,10 @@ namespace ImageFormats
           this.ParseChunks(stream, ref PageNum);
         }
         else
-          stream.Seek((long) (this.FormSize - 4U), IGSeekOrigin.Current);
+          stream.Seek((long) (this.FormSize - 4U), IGSeekOrigin.CURRENT);
       }
 
-      public void ReadChunkList(ImageStream stream, ref int PageNum)
+      public void ReadChunkList(EndianStream stream, ref int PageNum)
       {
         stream.ReadInt32();
         uint chunkId = (uint) stream.ReadInt32();
@@ -1067,7 +1067,7 @@ namespace ImageFormats
                 continue;
               }
               index += this.FormSize - 4U;
-              stream.Seek((long) (this.FormSize - 4U), IGSeekOrigin.Current);
+              stream.Seek((long) (this.FormSize - 4U), IGSeekOrigin.CURRENT);
               continue;
             case 1179603533:
               this.ReadForm(stream, ref PageNum);
@@ -1076,7 +1076,7 @@ namespace ImageFormats
               this.FormSize = (uint) stream.ReadInt32();
               index += 4U;
               index += this.FormSize;
-              stream.Seek((long) this.FormSize, IGSeekOrigin.Current);
+              stream.Seek((long) this.FormSize, IGSeekOrigin.CURRENT);
               continue;
           }
         }
@@ -1087,14 +1087,14 @@ namespace ImageFormats
         if (imMetadataNode == null || !(imMetadataNode is ImGearMetadataTree))
           return;
         ImGearMetadataTree imGearMetadataTree = (ImGearMetadataTree) imMetadataNode;
-        if (imGearMetadataTree.Format != ImGearMetadataFormats.ImGearIFFMetadataFormat || imGearMetadataTree.Tag != 37)
+        if (imGearMetadataTree.Format != ImGearMetadataFormats.ImGearIFF || imGearMetadataTree.Tag != 37)
           return;
         foreach (ImGearMetadataNode child in imGearMetadataTree.Children)
         {
           if (child is ImGearMetadataLeaf)
           {
             ImGearMetadataLeaf imGearMetadataLeaf = (ImGearMetadataLeaf) child;
-            if (imGearMetadataLeaf.Format != ImGearMetadataFormats.ImGearIFFMetadataFormat)
+            if (imGearMetadataLeaf.Format != ImGearMetadataFormats.ImGearIFF)
               break;
             switch (imGearMetadataLeaf.Tag)
             {
@@ -1140,10 +1140,10 @@ namespace ImageFormats
         }
       }
 
-      public override ImGearCompressions CommonCompression => this.Bmhd.compression <= (byte) 0 ? ImGearCompressions.None : ImGearCompressions.IFF_RLE;
+      public override ImGearCompressions CommonCompression => this.Bmhd.compression <= (byte) 0 ? ImGearCompressions.NONE : ImGearCompressions.RLE;
     }
 
-    private class IffOptions : FormatOptions
+    private class IffOptions : Codecs.FormatOptions
     {
       public IffOptions()
       {

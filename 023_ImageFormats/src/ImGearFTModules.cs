@@ -3,14 +3,14 @@ using System.Collections;
 using System.Text;
 using ImageGear.Core;
 using ImageGear.Formats;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 namespace ImageFormats
 {
 	internal class PsdCodec2:PsdCodec
 	{
-		public override bool CanBeDetected(ImageStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			bool retVal = false;
 
@@ -25,8 +25,8 @@ namespace ImageFormats
 			return retVal;
 		}
 		
-		public override void WritePage(ImGearRasterPage Page, ImageStream igStream, int PageNum, 
-			ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions)
+		public override void WritePage(ImGearRasterPage Page, EndianStream igStream, int PageNum, 
+			ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
 			SavePage(Page, igStream, PageNum, Compression, SaveMode, saveOptions, frmtOptions, 2);
 		}
@@ -40,21 +40,21 @@ namespace ImageFormats
 		{
 		}
 	
-		private partial class PcxHeader: FormatHeader
+		private partial class PcxHeader: FormatInfoBase
 		{		
 			public override ImGearCompressions CommonCompression
 			{
 				get
 				{
 					if (_Header.Encoding == 0)
-						return ImGearCompressions.igcNone;
+						return ImGearCompressions.NONE;
 					else
-						return ImGearCompressions.igcRL;
+						return ImGearCompressions.RLE;
 				}
 			}
 		}
 		
-		public class PcxSaveOptions: FormatOptions {}
+		public class PcxSaveOptions: Codecs.FormatOptions {}
 		
 		#endregion
 
@@ -87,25 +87,25 @@ namespace ImageFormats
 			RegisterFormat();
 		}
 
-		public override FormatOptions GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			return new PcxSaveOptions();
 		}
 
-		public override int GetPageCount(ImageStream Stream, FormatOptions FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 		{
 			return 1;
 		}
 		
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, 
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, 
 			ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			ArrayList pairsArray = new ArrayList();
 
-			pairsArray.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.igcsGray, 1, 0, null)); 
-			pairsArray.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.igcsGray, 4, 0, null));
-			pairsArray.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.igcsGray, 8, 0, null));
-			pairsArray.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.igcsRGBE, 8, 0, null));
+			pairsArray.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 1, 0, null)); 
+			pairsArray.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 4, 0, null));
+			pairsArray.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 8, 0, null));
+			pairsArray.Add(new PixelFormat(ImGearColorSpaceIDs.igcsRGBE, 8, 0, null));
 
 			return SavingParamsBuilder.Build(page, pairsArray, saveOptions, allocateBuffers);		
 		}
@@ -143,7 +143,7 @@ namespace ImageFormats
 			return sum;
 		}
 
-		private void EncodeBlock(ImageStream igStream, byte[] data, int offset, int length)
+		private void EncodeBlock(EndianStream igStream, byte[] data, int offset, int length)
 		{
 			int start, end;
 			byte[] pair = new byte[2];
@@ -171,15 +171,15 @@ namespace ImageFormats
 			}
 		}
 
-		public override void WritePage(ImGearRasterPage Page, ImageStream Stream, int PageNum, ImGearCompressions Compression, 
-			ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions)
+		public override void WritePage(ImGearRasterPage Page, EndianStream Stream, int PageNum, ImGearCompressions Compression, 
+			ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
 			PcxSaveOptions options = (PcxSaveOptions)frmtOptions;
 
-			using (SavingParams savingParams = base.GetSavingParams(Page, options, Compression, saveOptions))
+			using (ConversionResult savingParams = base.GetSavingParams(Page, options, Compression, saveOptions))
 			{
 				if (savingParams == null)
-					ImGearException.ThrowError(ImGearErrorCodes.Format_ImageIncompatible, "The image is incompatible with the output format and/or compression.", 12, (int)Compression);
+					ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", 12, (int)Compression);
 
 				ImGearRGBQuad[] palette = savingParams.Dib.Palette;
 				WriteHeader(Page, Stream, options, savingParams, ref palette);
@@ -202,7 +202,7 @@ namespace ImageFormats
 
 		#region HEADER PARSING
 
-		private ImGearRGBQuad[] ReadPalette(PcxHeader info, ImageStream igStream)
+		private ImGearRGBQuad[] ReadPalette(PcxHeader info, EndianStream igStream)
 		{
 			byte[] egaPalette = new byte[] {
 				0, 0, 0,     0, 0, 128,     0, 128, 0,     0, 128, 128,
@@ -284,28 +284,28 @@ namespace ImageFormats
 			// info-> page.Metadata
 			//----------------------------------
 			info.SetMetadata(new ImGearMetadataTree(ImGearMetadataFormats.mdfGx, PCX_HEADER));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_MANUFACTURER, info._Header.Manufacturer, ImGearNativeDataTypes.igtByte, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_VERSION, info._Header.Version_info, ImGearNativeDataTypes.igtByte, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_ENCODING, info._Header.Encoding, ImGearNativeDataTypes.igtByte, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_BITSPERPIXEL, info._Header.BitsPerPixel, ImGearNativeDataTypes.igtByte, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_XLEFT, info._Header.XLeft, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_YTOP, info._Header.YTop, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_XRIGHT, info._Header.XRight, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_YBOTTOM, info._Header.YBottom, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_HORZRES, info._Header.HorzRes, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_VERTRES, info._Header.VertRes, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_PALETTE, info._Header.Palette, ImGearNativeDataTypes.igtByte, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_RESERVED1, info._Header.Reserved1, ImGearNativeDataTypes.igtByte, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_NUMBITPLANES, info._Header.NumBitPlanes, ImGearNativeDataTypes.igtByte, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_BYTESPERLINE, info._Header.bytesPerLine, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_PALETTEINFO, info._Header.PaletteInfo, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_PALETTEINFO, info._Header.PaletteInfo, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_HORZSCREENSIZE, info._Header.HorzScreenSize, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_VERTSCREENSIZE, info._Header.VertScreenSize, ImGearNativeDataTypes.igtShort, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_RESERVED2, info._Header.Reserved2, ImGearNativeDataTypes.igtShort, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_MANUFACTURER, info._Header.Manufacturer, ImGearNativeDataTypes.UINT8, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_VERSION, info._Header.Version_info, ImGearNativeDataTypes.UINT8, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_ENCODING, info._Header.Encoding, ImGearNativeDataTypes.UINT8, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_BITSPERPIXEL, info._Header.BitsPerPixel, ImGearNativeDataTypes.UINT8, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_XLEFT, info._Header.XLeft, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_YTOP, info._Header.YTop, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_XRIGHT, info._Header.XRight, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_YBOTTOM, info._Header.YBottom, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_HORZRES, info._Header.HorzRes, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_VERTRES, info._Header.VertRes, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_PALETTE, info._Header.Palette, ImGearNativeDataTypes.UINT8, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_RESERVED1, info._Header.Reserved1, ImGearNativeDataTypes.UINT8, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_NUMBITPLANES, info._Header.NumBitPlanes, ImGearNativeDataTypes.UINT8, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_BYTESPERLINE, info._Header.bytesPerLine, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_PALETTEINFO, info._Header.PaletteInfo, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_PALETTEINFO, info._Header.PaletteInfo, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_HORZSCREENSIZE, info._Header.HorzScreenSize, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_VERTSCREENSIZE, info._Header.VertScreenSize, ImGearNativeDataTypes.INT16, true));
+			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_RESERVED2, info._Header.Reserved2, ImGearNativeDataTypes.INT16, true));
 		}
 		
-		public override FormatHeader DecodeHeader(ImageStream igStream, int PageNum, bool ReadMetaData, FormatOptions frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			PcxHeader retVal = new PcxHeader();
 			long oldPst = igStream.Position;
@@ -343,16 +343,16 @@ namespace ImageFormats
 			retVal.SetPalette(ReadPalette(retVal, igStream));
 
 			if ((retVal._Header.BitsPerPixel * retVal._Header.NumBitPlanes) == 0 || ((retVal._Header.XRight - retVal._Header.XLeft + 1) <= 0) || ((retVal._Header.YBottom - retVal._Header.YTop + 1) <= 0))
-				ImGearException.ThrowError(ImGearErrorCodes.Format_CorruptedHeader);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT);
 
 			if ((long)retVal._Header.bytesPerLine * 8 < (long)(retVal._Header.XRight - retVal._Header.XLeft + 1) * retVal._Header.BitsPerPixel)
-				ImGearException.ThrowError(ImGearErrorCodes.Format_CorruptedHeader);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT);
 
 			return retVal;
 		}
 		#endregion
 		
-		private void DecodeBlock(ImageStream igStream, byte[] data, int blockSize, ref RLE_INFO rlePacket, long streamSize)
+		private void DecodeBlock(EndianStream igStream, byte[] data, int blockSize, ref RLE_INFO rlePacket, long streamSize)
 		{
 			byte Byte;
 			byte ValueB;
@@ -408,7 +408,7 @@ namespace ImageFormats
 	
 		#region READ RGB
 	
-		private void ReadRGB(ImGearRasterPage page, ImageStream igStream, PcxHeader UniHdr)
+		private void ReadRGB(ImGearRasterPage page, EndianStream igStream, PcxHeader UniHdr)
 		{
 			RasterDib dib = (RasterDib)page.DIB;
 			byte[] rgb = null;
@@ -450,7 +450,7 @@ namespace ImageFormats
 
 		#region READ GRAYSCALE
 
-		private void ReadGray(ImGearRasterPage page, ImageStream igStream, PcxHeader UniHdr)
+		private void ReadGray(ImGearRasterPage page, EndianStream igStream, PcxHeader UniHdr)
 		{
 			RasterDib dib = (RasterDib)page.DIB;
 			byte[] raster = new byte[UniHdr._Header.bytesPerLine];
@@ -488,7 +488,7 @@ namespace ImageFormats
 		}
 
 
-		private void Read16(ImGearRasterPage page, ImageStream igStream, PcxHeader UniHdr)
+		private void Read16(ImGearRasterPage page, EndianStream igStream, PcxHeader UniHdr)
 		{
 			RasterDib dib = (RasterDib)page.DIB;
 			int width = UniHdr._Header.bytesPerLine * UniHdr._Header.NumBitPlanes;
@@ -564,7 +564,7 @@ namespace ImageFormats
 		}
 
 
-		private void ReadBi(ImGearRasterPage page, ImageStream igStream, PcxHeader UniHdr)
+		private void ReadBi(ImGearRasterPage page, EndianStream igStream, PcxHeader UniHdr)
 		{
 			BilevelDib dib = (BilevelDib)page.DIB;
 			int length = Math.Max(CALC_ROW_WIDTH(dib.Width, 1), UniHdr._Header.bytesPerLine);
@@ -585,7 +585,7 @@ namespace ImageFormats
 
 		#endregion
 
-		public override void DecodePixels(ImGearRasterPage igPage, ImageStream igStream, FormatHeader UniHdr)
+		public override void DecodePixels(ImGearRasterPage igPage, EndianStream igStream, FormatInfoBase UniHdr)
 		{
 			// !! Only specified types of PCX are actually handled there !!
 			PcxHeader info = (PcxHeader)UniHdr;
@@ -599,7 +599,7 @@ namespace ImageFormats
 			}
 		}
 		
-		public override bool CanBeDetected(ImageStream igStream)
+		public override bool CanBeDetected(EndianStream igStream)
 		{
 			if (!igStream.CheckLength(3))
 			{
@@ -620,13 +620,13 @@ namespace ImageFormats
 			return false;
 		}
 
-		public override ImGearRasterPage CreatePage(FormatHeader formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			PcxHeader ras_info = (PcxHeader)formatHeader;
 			ImGearRasterPage retVal = null;
 			int[] bpc;
 			ImGearResolution res = new ImGearResolution();
-			res.Units = ImGearResolutionUnits.igUnitsCentimeter;
+			res.Units = ImGearResolutionUnits.CENTIMETERS;
 			res.XDenominator = res.YDenominator = 1;
 
 			if (ras_info._Header.HorzRes == 0 && ras_info._Header.VertRes == 0)
@@ -646,20 +646,20 @@ namespace ImageFormats
 				case 1:
 					bpc = new int[1]{1};
 					retVal = new ImGearRasterPage(ras_info._Header.XRight - ras_info._Header.XLeft + 1, ras_info._Header.YBottom - ras_info._Header.YTop + 1, 
-						new ImGearColorSpace(ImGearColorSpaceIDs.igcsGray), bpc, false);
+						new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), bpc, false);
 				
 					break;
 				case 4:
 					bpc = new int[1]{4};
 					retVal = new ImGearRasterPage(ras_info._Header.XRight - ras_info._Header.XLeft + 1, ras_info._Header.YBottom - ras_info._Header.YTop + 1, 
-						new ImGearColorSpace(ImGearColorSpaceIDs.igcsGray), bpc, false);
+						new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), bpc, false);
 				
 					break;
 				case 8:
 					bpc = new int[1]{8};
 
 					retVal = new ImGearRasterPage(ras_info._Header.XRight - ras_info._Header.XLeft + 1, ras_info._Header.YBottom - ras_info._Header.YTop + 1, 
-						new ImGearColorSpace(ImGearColorSpaceIDs.igcsGray), bpc, false);
+						new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), bpc, false);
 				
 					break;
 				case 24:

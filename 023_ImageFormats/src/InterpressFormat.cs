@@ -1,27 +1,27 @@
 using System;
 using ImageGear.Core;
 using ImageGear.Formats;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 
 namespace ImageFormats
 {
 	// Interpress ImgFormat
-	internal class InterpressFormat : __ne7f6c011776e8db7cd330b54
+	internal class InterpressFormat : RasterFormatBase
 	{
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, __n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			return null;
 		}
 
 		public InterpressFormat()
 		{
-			p();
+			RegisterFormat();
 			InitializeFormat();
 		}
 
-		public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			InterpressHeader hdr = (InterpressHeader) formatHeader;
 			int[] ImageType = new int[1];
@@ -36,7 +36,7 @@ namespace ImageFormats
 			return igPage;
 		}
 
-		public override bool CanBeDetected(ImageStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			bool retVal = false;
 			if(!stream.CheckLength(36))
@@ -55,7 +55,7 @@ namespace ImageFormats
 			return retVal;
 		}
 
-		public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ImageStream stream, int PageNum, bool ReadMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			InterpressHeader hdr = new InterpressHeader();
 			hdr.ReadHeader(stream);
@@ -65,26 +65,26 @@ namespace ImageFormats
 			return hdr;
 		}
 
-		public override __n5feceb66ffc86f38d952786c GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			return null;
 		}
 
-		public override int GetPageCount(ImageStream Stream, __n5feceb66ffc86f38d952786c FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 		{
 			// The format holds a single page.
 			return 1;
 		}
 
-		public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions,
-			__n5feceb66ffc86f38d952786c frmtOptions)
+		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions,
+			Codecs.FormatOptions frmtOptions)
 		{
 			// The base converter is expected to return null here, so saving always fails with
 			// CannotSaveImage.
-			using(SavingParams rasterFormatConvertor = base.a(page, frmtOptions, compression, saveOptions))
+			using(ConversionResult rasterFormatConvertor = base.a(page, frmtOptions, compression, saveOptions))
 			{
 				if (rasterFormatConvertor == null)
-					ImGearException.ThrowError(ImGearErrorCodes.CannotSaveImage, "The image is incompatible with the output format and/or compression.", 
+					ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT, "The image is incompatible with the output format and/or compression.", 
 						(int) ImGearFormats.FormatXIpheader, (int) compression);
 			}
 		}
@@ -103,7 +103,7 @@ namespace ImageFormats
 		}
 
 		// Call this function to read image data
-		public override void DecodePixels(ImGearRasterPage igPage, ImageStream stream, __n4e07408562bedb8b60ce05c1 UniHdr)
+		public override void DecodePixels(ImGearRasterPage igPage, EndianStream stream, FormatInfoBase UniHdr)
 		{
 			InterpressHeader hdr = (InterpressHeader) UniHdr;
 			BilevelDib bitmap = (BilevelDib) igPage.DIB;
@@ -134,7 +134,7 @@ namespace ImageFormats
 			// an error.
 			if(padding != 0x70 || width < 0 || width > 1 || height < 5 || height > 8 || lineLength <= 0)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.CannotReadImage, "Invalid compression.");
+				ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS, "Invalid compression.");
 			}
 
 			// The 8 extra bits hold the trailing trim byte for uncompressed rows and leave room
@@ -269,7 +269,7 @@ namespace ImageFormats
 						// Output run
 						if (compMode + 4 > lineLength-colNumber)
 						{
-							ImGearException.ThrowError(ImGearErrorCodes.CannotReadImage, "Invalid pixel data.");
+							ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS, "Invalid pixel data.");
 						}
 
 						ByteArrayUtil.a(rCur, colNumber, compMode, 0x00);
@@ -328,7 +328,7 @@ namespace ImageFormats
 			} // Output end block		
 		}
 
-		class InterpressHeader : __n4e07408562bedb8b60ce05c1
+		class InterpressHeader : FormatInfoBase
 		{
 			public short Width; // HSize
 			public short Height; // VSize
@@ -336,23 +336,23 @@ namespace ImageFormats
 
 			public InterpressHeader()
 			{
-				Resolution.Units = ImGearResolutionUnits.ResolutionInches;
+				Resolution.Units = ImGearResolutionUnits.INCHES;
 				Resolution.XNumerator = Resolution.YNumerator = 0;
 				Resolution.XDenominator = Resolution.YDenominator = 1;
 			}
-			public void ReadHeader(ImageStream stream)
+			public void ReadHeader(EndianStream stream)
 			{
-				stream.a(IGByteOrder.IGByteOrderBigEndian);
-				stream.Seek(474, IGSeekOrigin.Begin);
+				stream.a(IGByteOrder.BIG_ENDIAN);
+				stream.Seek(474, IGSeekOrigin.BEGIN);
 				// Height, width and resolution are read as big-endian 16-bit values at fixed file
 				// offsets. Width and height come from separate offsets, with height read first.
 				this.Height = stream.a();
-				stream.Seek(478, IGSeekOrigin.Begin);
+				stream.Seek(478, IGSeekOrigin.BEGIN);
 				Width = stream.a();
-				stream.Seek(496, IGSeekOrigin.Begin);
+				stream.Seek(496, IGSeekOrigin.BEGIN);
 				Resolution.YNumerator = Resolution.XNumerator = stream.a();
 				Resolution.YDenominator = Resolution.XDenominator = stream.a();
-				stream.Seek(502, IGSeekOrigin.Begin);
+				stream.Seek(502, IGSeekOrigin.BEGIN);
 				base.a(new ImGearRGBQuad[2]);
 				// Palette index 0 is white and index 1 is black.
 				base.a()[0].Red = base.a()[0].Green = base.a()[0].Blue = 0xff;
@@ -366,7 +366,7 @@ namespace ImageFormats
 		}
 
 
-		class InterpressOptions : __n5feceb66ffc86f38d952786c
+		class InterpressOptions : Codecs.FormatOptions
 		{
 			public InterpressOptions()
 			{

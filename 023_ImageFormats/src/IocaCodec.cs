@@ -1,8 +1,8 @@
 using System.Collections;
 using ImageGear.Core;
 using ImageGear.Formats;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 namespace ImageFormats
 {
@@ -29,7 +29,7 @@ namespace ImageFormats
 		/// <param name="stream"> stream </param>
 		/// <param name="frmtOptions"> IOCAReadOptions </param>
 		/// <returns>count of the pages in the file</returns>
-		public override int GetPageCount(ImageStream stream, FormatOptions frmtOptions)
+		public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
 		{
 			// Only one page is ever reported, whatever the stream holds.
 			return 1;
@@ -41,7 +41,7 @@ namespace ImageFormats
 		/// <param name="page">raster page</param>
 		/// <param name="stream">stream</param>
 		/// <param name="header">header</param>
-		public override void DecodePixels(ImGearRasterPage page, ImageStream stream, FormatHeader header)
+		public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
 		{
 			IocaCodec.IocaHeader hdr = (IocaHeader)header;
 			ImGearDIB dib = page.DIB;
@@ -56,7 +56,7 @@ namespace ImageFormats
 						// Steps back over the four bytes ParseHeader consumed for the extended
 						// IMAGEDATA marker (code byte, code, 16-bit length), so the segment stream
 						// starts at the segment header.
-						stream.Seek(-4, IGSeekOrigin.Current);
+						stream.Seek(-4, IGSeekOrigin.CURRENT);
 						ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false, GetDefaultBufferSize());
 
 						{
@@ -69,7 +69,7 @@ namespace ImageFormats
 					FaxDecoder fax = new FaxDecoder(hdr.fh.BitOrder == 1 ? true : false, false);
 					// Same four-byte rewind as the T4 1D case, so the segment stream sees the
 					// IMAGEDATA header.
-					stream.Seek(-4, IGSeekOrigin.Current);
+					stream.Seek(-4, IGSeekOrigin.CURRENT);
 					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false, GetDefaultBufferSize());
 
 					{
@@ -81,7 +81,7 @@ namespace ImageFormats
 				{
 					FaxDecoder fax = new FaxDecoder(hdr.fh.BitOrder == 1 ? true : false, false);
 					// Same four-byte rewind as the T4 1D case.
-					stream.Seek(-4, IGSeekOrigin.Current);
+					stream.Seek(-4, IGSeekOrigin.CURRENT);
 					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false,
 						65535
 						);
@@ -92,13 +92,13 @@ namespace ImageFormats
 				}
 				break;
 				case 0x83: //IOCA_T85:
-					ImGearException.ThrowError(ImGearErrorCodes.errUnimplemented, "JPEG compression is not supported for IOCA and MO:DCA files.");
+					ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "JPEG compression is not supported for IOCA and MO:DCA files.");
 					break;
 				case 0x01: //IOCA_MMR:
 				{
 					FaxDecoder fax = new FaxDecoder(hdr.fh.BitOrder == 1 ?  true : false, false);
 					// Same four-byte rewind as the T4 1D case.
-					stream.Seek(-4, IGSeekOrigin.Current);
+					stream.Seek(-4, IGSeekOrigin.CURRENT);
 					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false, 8188
 						);
 
@@ -113,7 +113,7 @@ namespace ImageFormats
 					// Same four-byte rewind as the T4 1D case. Here the segment size comes from
 					// the length stored by the extended IMAGEDATA marker rather than a fixed
 					// buffer size.
-					stream.Seek(-4, IGSeekOrigin.Current);
+					stream.Seek(-4, IGSeekOrigin.CURRENT);
 					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false, hdr.fh.FirstIOCASegmentSize);
 
 					{
@@ -122,19 +122,19 @@ namespace ImageFormats
 				}
 				break;
 				case 0x06: //IOCA_RUN_LENGTH:
-					ImGearException.ThrowError(ImGearErrorCodes.errUnimplemented, "Run Length compression is not supported for IOCA and MO:DCA  files.");	
+					ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "Run Length compression is not supported for IOCA and MO:DCA  files.");	
 					break;
 				case 0x08: //IOCA_ABIC:
-					ImGearException.ThrowError(ImGearErrorCodes.errUnimplemented, "ABIC (bilevel Q-coder) compression is not supported for IOCA and MO:DCA files.");
+					ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "ABIC (bilevel Q-coder) compression is not supported for IOCA and MO:DCA files.");
 					break;
 				case 0x0a: //IOCA_GRAY_ABIC:
-					ImGearException.ThrowError(ImGearErrorCodes.errUnimplemented, "ABIC Grey compression is not supported for IOCA and MO:DCA files.");
+					ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "ABIC Grey compression is not supported for IOCA and MO:DCA files.");
 					break;
 				case 0x0b: //IOCA_OS2_COLOR:
-					ImGearException.ThrowError(ImGearErrorCodes.errUnimplemented, "Color Compression for OS/2 is not supported for IOCA and MO:DCA files.");
+					ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "Color Compression for OS/2 is not supported for IOCA and MO:DCA files.");
 					break;
 				default:
-					ImGearException.ThrowError(ImGearErrorCodes.errUnimplemented, "ABIC compression is  not supported for IOCA and MO:DCA files.");
+					ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "ABIC compression is  not supported for IOCA and MO:DCA files.");
 					break;
 			}		
 		}
@@ -144,7 +144,7 @@ namespace ImageFormats
 		/// </summary>
 		/// <param name="stream">stream</param>
 		/// <returns>data read</returns>
-		public static IocaHeader ParseHeader(ImageStream stream)
+		public static IocaHeader ParseHeader(EndianStream stream)
 		{
 
 			ushort firstSegSize=0;
@@ -175,10 +175,10 @@ namespace ImageFormats
 				switch (beginCode)
 				{
 					case ICAMarkers.BEGINCONTENT:
-						stream.Seek(paramLen, IGSeekOrigin.Current);
+						stream.Seek(paramLen, IGSeekOrigin.CURRENT);
 						break;
 					case ICAMarkers.LUT:
-						stream.Seek(paramLen, IGSeekOrigin.Current);
+						stream.Seek(paramLen, IGSeekOrigin.CURRENT);
 						break;
 					// Reads nine bytes in this order: one unit byte, X and Y resolution, width,
 					// height. The writer emits the same layout after 0x94 0x09.
@@ -189,7 +189,7 @@ namespace ImageFormats
 						// Unit byte 0 maps to horizontal inches, 1 to vertical inches, and
 						// anything else leaves the units undefined. The resolution is kept as a
 						// fraction over 1, for example 300 becomes 300/1.
-						res.fh.Res = new ImGearResolution(res.fh.SizeUnits == 0 ? ImGearResolutionUnits.irsInchesHorizRes : ((res.fh.SizeUnits == 1 ? ImGearResolutionUnits.irsInchesVerticRes : ImGearResolutionUnits.irsUndefined)));
+						res.fh.Res = new ImGearResolution(res.fh.SizeUnits == 0 ? ImGearResolutionUnits.INCHES : ((res.fh.SizeUnits == 1 ? ImGearResolutionUnits.INCHES : ImGearResolutionUnits.NO_ABS)));
 						res.fh.Res.XNumerator = (int)res.fh.XRes;
 						res.fh.Res.XDenominator = 1;
 						res.fh.Res.YNumerator = (int)res.fh.YRes;
@@ -237,7 +237,7 @@ namespace ImageFormats
 		/// <param name="pageNum">number of the page to read</param>
 		/// <param name="readMetaData">read meta data flag</param>
 		/// <returns>header</returns>
-		public override FormatHeader DecodeHeader(ImageStream stream, int pageNum, bool readMetaData, FormatOptions frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			IocaHeader res = ParseHeader(stream);
 			// A two-entry palette for the bilevel page: index 0 is black and index 1 is white.
@@ -253,15 +253,15 @@ namespace ImageFormats
 				// when the caller asks for metadata; otherwise MetadataTree stays unset and
 				// CreatePage attaches that unset value.
 				res.MetadataTree = new ImGearMetadataTree(ImGearMetadataFormats.IOCA,6);
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1001, res.fh.Width, ImGearNativeDataTypes.USHORT, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1002, res.fh.Height, ImGearNativeDataTypes.USHORT, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1003, res.fh.IdeSize, ImGearNativeDataTypes.USHORT, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1004, res.fh.XRes, ImGearNativeDataTypes.USHORT, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1005, res.fh.YRes, ImGearNativeDataTypes.USHORT, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1006, res.fh.BitOrder, ImGearNativeDataTypes.BYTE, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1007, res.fh.SizeUnits, ImGearNativeDataTypes.BYTE, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1008, res.fh.CompressionType, ImGearNativeDataTypes.BYTE, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1009, res.fh.FillOrder, ImGearNativeDataTypes.USHORT, false));
+				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1001, res.fh.Width, ImGearNativeDataTypes.UINT16, false));
+				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1002, res.fh.Height, ImGearNativeDataTypes.UINT16, false));
+				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1003, res.fh.IdeSize, ImGearNativeDataTypes.UINT16, false));
+				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1004, res.fh.XRes, ImGearNativeDataTypes.UINT16, false));
+				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1005, res.fh.YRes, ImGearNativeDataTypes.UINT16, false));
+				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1006, res.fh.BitOrder, ImGearNativeDataTypes.UINT8, false));
+				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1007, res.fh.SizeUnits, ImGearNativeDataTypes.UINT8, false));
+				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1008, res.fh.CompressionType, ImGearNativeDataTypes.UINT8, false));
+				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1009, res.fh.FillOrder, ImGearNativeDataTypes.UINT16, false));
 				
 			}
 
@@ -269,19 +269,19 @@ namespace ImageFormats
 		}
 
 		/// <summary>
-		/// Prepare SavingParams structs to call encoder functions
+		/// Prepare ConversionResult structs to call encoder functions
 		/// </summary>
 		/// <param name="page"> ImGearRasterPage page </param>
 		/// <param name="frmtOptions"> IOCAReadOptions </param>
 		/// <param name="compression"> required IOCA compression</param>
 		/// <param name="saveOptions"> save options </param>
 		/// <returns>saving parameters</returns>
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			ArrayList desiredColorSpaces = new ArrayList();
 			//pbm only
-			desiredColorSpaces.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.I, 1, 0, null));
-			SavingParams res = SavingParamsBuilder.PrepareSavingParams(page, desiredColorSpaces, saveOptions, allocateBuffers);
+			desiredColorSpaces.Add(new PixelFormat(ImGearColorSpaceIDs.I, 1, 0, null));
+			ConversionResult res = RasterConversion.PrepareForSave(page, desiredColorSpaces, saveOptions, allocateBuffers);
 			return res;
 		}
 
@@ -290,7 +290,7 @@ namespace ImageFormats
 		/// </summary>
 		/// <param name="stream">stream</param>
 		/// <returns>true if can be detected, false if not</returns>
-		public override bool CanBeDetected(ImageStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			// Two bytes are needed for the signature; a shorter stream is rejected without being
 			// read.
@@ -307,7 +307,7 @@ namespace ImageFormats
 				);
 		}
 
-		public override FormatOptions GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			IocaOptions options = new IocaOptions();
 			return options;
@@ -318,12 +318,12 @@ namespace ImageFormats
 		/// </summary>
 		/// <param name="header"> header for the page</param>
 		/// <returns>constructed ImGearPage</returns>
-		public override ImGearRasterPage CreatePage(FormatHeader header)
+		public override ImGearRasterPage CreatePage(FormatInfoBase header)
 		{
 			IocaHeader UIHeader = (IocaHeader)header;
 			// One bit per pixel bilevel page, sized from the header's 16-bit width and height.
 			ImGearRasterPage page = new ImGearRasterPage(UIHeader.fh.Width, UIHeader.fh.Height,
-				new ImGearColorSpace(ImGearColorSpaceIDs.Bilevel), new int[] {1}, false);
+				new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), new int[] {1}, false);
 			
 			page.DIB.ImageResolution = UIHeader.fh.Res;
 
@@ -341,7 +341,7 @@ namespace ImageFormats
 		/// <param name="stream"> stream </param>
 		/// <param name="compression">compression</param>
 		internal static void WriteFileHeader(ImGearRasterPage page,
-			ImageStream stream, 
+			EndianStream stream, 
 			ImGearCompressions compression)
 		{
 			//segment info
@@ -366,17 +366,17 @@ namespace ImageFormats
 				// and horizontal-inch-style units as 0, after converting the resolution to match.
 				// Other units are written as 2 and left unconverted.
 				if ((res.Units == ImGearResolutionUnits.irsDotPerMillimeter)|| 
-					(res.Units == ImGearResolutionUnits.irsInchesVerticRes) ||
-					(res.Units == ImGearResolutionUnits.irsInches))
+					(res.Units == ImGearResolutionUnits.INCHES) ||
+					(res.Units == ImGearResolutionUnits.INCHES))
 				{
 					sizeUnits = 1;
-					res.ConvertUnits(ImGearResolutionUnits.irsInchesVerticRes);
+					res.ConvertUnits(ImGearResolutionUnits.INCHES);
 				}
-				else if ((res.Units == ImGearResolutionUnits.irsDotsPerCentimeter)|| 
-					(res.Units == ImGearResolutionUnits.irsInchesHorizRes))
+				else if ((res.Units == ImGearResolutionUnits.CENTIMETERS)|| 
+					(res.Units == ImGearResolutionUnits.INCHES))
 				{
 					sizeUnits = 0;
-					res.ConvertUnits(ImGearResolutionUnits.irsInchesHorizRes);
+					res.ConvertUnits(ImGearResolutionUnits.INCHES);
 				}
 				else
 				{
@@ -396,21 +396,21 @@ namespace ImageFormats
 				byte iocaCompression = 0x00;
 				switch(compression)
 				{
-					case ImGearCompressions.IG_COMPRESSION_IOCA_UNCOMPRESSED:
+					case ImGearCompressions.NONE:
 						iocaCompression = 0x80;
 						break;
-					case ImGearCompressions.IG_COMPRESSION_IOCA_T4_1D:
+					case ImGearCompressions.CCITT_G3:
 						iocaCompression = 0x80;
 						break;
-					case ImGearCompressions.IG_COMPRESSION_IOCA_T6:
+					case ImGearCompressions.CCITT_G4:
 						iocaCompression = 0x82;
 						break;
 					case ImGearCompressions.IG_COMPRESSION_CCITT:
 						iocaCompression = 0x01;
 						break;
-					case ImGearCompressions.IG_COMPRESSION_CCITTFAX3:
+					case ImGearCompressions.CCITT_G3:
 						break;
-					case ImGearCompressions.IG_COMPRESSION_CCITTFAX4:
+					case ImGearCompressions.CCITT_G4:
 						break;
 				}
 
@@ -431,7 +431,7 @@ namespace ImageFormats
 
 		#region  private structs
 
-		public class IocaHeader : FormatHeader
+		public class IocaHeader : FormatInfoBase
 		{
 			/// <summary>
 			/// Maps the raw header compression code to the library's compression enum. Unlisted
@@ -447,10 +447,10 @@ namespace ImageFormats
 							res = ImGearCompressions.IG_COMPRESSION_CCITT;
 							break;
 						case 0x3:
-							res = ImGearCompressions.IG_COMPRESSION_CCITTFAX3;
+							res = ImGearCompressions.CCITT_G3;
 							break;
 						case 0x6:
-							res = ImGearCompressions.IG_COMPRESSION_PACKEDBITS;
+							res = ImGearCompressions.PACKED_BITS;
 							break;
 						case 0x8:
 							res = ImGearCompressions.IG_COMPRESSION_ARITHMETIC;
@@ -459,22 +459,22 @@ namespace ImageFormats
 							res = ImGearCompressions.IG_COMPRESSION_GRAY_ARITHMETIC;
 							break;
 						case 0xb:
-							res = ImGearCompressions.IG_COMPRESSION_CCITTFAX3;
+							res = ImGearCompressions.CCITT_G3;
 							break;
 						case 0x80:
-							res = ImGearCompressions.IG_COMPRESSION_IOCA_T4_1D;
+							res = ImGearCompressions.CCITT_G3;
 							break;
 						case 0x81:
-							res = ImGearCompressions.IG_COMPRESSION_IOCA_T4_2D;
+							res = ImGearCompressions.CCITT_G32D;
 							break;
 						case 0x82:
-							res = ImGearCompressions.IG_COMPRESSION_IOCA_T6;
+							res = ImGearCompressions.CCITT_G4;
 							break;
 						case 0x83:
-							res = ImGearCompressions.IG_COMPRESSION_IOCA_JPEG;
+							res = ImGearCompressions.JPEG;
 							break;
 						default:
-							res = ImGearCompressions.IG_COMPRESSION_IOCA_UNCOMPRESSED;
+							res = ImGearCompressions.NONE;
 							break;
 					}
 					return res;
@@ -482,7 +482,7 @@ namespace ImageFormats
 			}
 
 		}
-		public class IocaOptions : FormatOptions
+		public class IocaOptions : Codecs.FormatOptions
 		{
 			public IocaOptions()
 				: base()

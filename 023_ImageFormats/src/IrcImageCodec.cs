@@ -1,12 +1,12 @@
 using System.Collections;
 using ImageGear.Core;
 using ImageGear.Formats;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 namespace ImageFormats
 {
-	internal class IrcImageCodec : RasterFormatBase
+	internal partial class IrcImageCodec : RasterFormatBase
 	{
 		public IrcImageCodec()
 		{
@@ -14,7 +14,7 @@ namespace ImageFormats
 		}
 
 		#region  Overrided methods
-		public override int GetPageCount(ImageStream stream, FormatOptionsBase frmtOptions)
+		public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
 		{
 			// The format holds a single page, so this is always 1 and the stream is not read.
 			return 1;
@@ -22,9 +22,9 @@ namespace ImageFormats
 
 #region  decompression methods
 		
-		public override BaseStreamHeader DecodeHeader(ImageStream stream, int pageNum, bool readMetaData, FormatOptionsBase frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
 		{
-			stream.SetByteOrder(IGByteOrder.LittleEndian);
+			stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			IrcHeader header = new IrcHeader();
 
 			header.commonHeader.BitCount	= 0;
@@ -32,72 +32,72 @@ namespace ImageFormats
 
 			// Header layout from the start of the stream: 8 signature bytes, 20 skipped bytes,
 			// then an 8-byte compression tag at offset 28.
-			stream.Seek(8, IGSeekOrigin.Current); 
-			stream.Seek(20, IGSeekOrigin.Current);
+			stream.Seek(8, IGSeekOrigin.CURRENT); 
+			stream.Seek(20, IGSeekOrigin.CURRENT);
 		
-			byte[] buff_source = stream.Read(8);
+			byte[] buff_source = stream.ReadBytes(8);
 			// Only the exact 8-character tag is accepted; any other value throws, so Compression
 			// is never left at its default.
-			if (AsciiConverter.GetStringFromByteArray(8, buff_source, 0) == "CCITT-G4")
+			if (TextCodec.GetDefaultString(8, buff_source, 0) == "CCITT-G4")
 			{
-				header.commonHeader.Compression = ImGearCompressions.IG_COMPRESSION_CCITT_G4;
+				header.commonHeader.Compression = ImGearCompressions.CCITT_G4;
 			}
 			else
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.IG_ERROR_UNSUPPORTED_IMAGE_FORMAT, 
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, 
 					"This type of compression is not supported.", 30, (int)header.commonHeader.Compression);
 			}
-			stream.Seek(8, IGSeekOrigin.Current);
+			stream.Seek(8, IGSeekOrigin.CURRENT);
 			header.commonHeader.Width		= stream.ReadInt32(); 
 			header.commonHeader.Height		= stream.ReadInt32();
 			// Zero or negative sizes are rejected here, before CreatePage allocates a page of
 			// Width by Height.
 			if (header.commonHeader.Width <= 0 || header.commonHeader.Height <= 0)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.IG_ERROR_UNSUPPORTED_IMAGE_FORMAT, 
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, 
 					"Invalid image dimensions.", header.commonHeader.Width, header.commonHeader.Height);
 			}
-			stream.Seek(4, IGSeekOrigin.Current);
+			stream.Seek(4, IGSeekOrigin.CURRENT);
 	  
-			byte[] resInfo = stream.Read(4);
+			byte[] resInfo = stream.ReadBytes(4);
 			// Only the first two bytes are checked; any other text leaves the resolution without
 			// absolute units, while the numerators are still read.
 			if (resInfo[0] == 'i' && resInfo[1] == 'n')
-				header.commonHeader.Res.Units = ImGearResolutionUnits.IG_RESOLUTION_INCH;
+				header.commonHeader.Res.Units = ImGearResolutionUnits.INCHES;
 			else 
-				header.commonHeader.Res.Units = ImGearResolutionUnits.IG_RESOLUTION_NO_ABS;
+				header.commonHeader.Res.Units = ImGearResolutionUnits.NO_ABS;
 			header.commonHeader.Res.XNumerator			= stream.ReadInt32();
 			// Resolution is stored as whole numbers, so each denominator is 1; for example, 300
 			// gives 300/1.
 			header.commonHeader.Res.XDenominator		= 1;
 			header.commonHeader.Res.YNumerator	= stream.ReadInt32();
 			header.commonHeader.Res.YDenominator = 1;
-			stream.Seek(4, IGSeekOrigin.Current);
+			stream.Seek(4, IGSeekOrigin.CURRENT);
 			header.commonHeader.ImgOffset						= stream.ReadInt32();
 			header.commonHeader.CurrOffset = stream.Position;
 
 			// Two-entry palette for the bilevel page: index 0 is black and index 1 is white.
-			header.Colors = new ImGearRGBQuad[2];
-			header.Colors[0].Red		= 
-				header.Colors[0].Green	= 
-				header.Colors[0].Blue	= 0;
-			header.Colors[1].Red		= 
-				header.Colors[1].Green	= 
-				header.Colors[1].Blue	= 255;
-			header.Colors[0].Reserved =
-				header.Colors[1].Reserved = 0x0;
+			header.Palette = new ImGearRGBQuad[2];
+			header.Palette[0].Red		= 
+				header.Palette[0].Green	= 
+				header.Palette[0].Blue	= 0;
+			header.Palette[1].Red		= 
+				header.Palette[1].Green	= 
+				header.Palette[1].Blue	= 255;
+			header.Palette[0].Reserved =
+				header.Palette[1].Reserved = 0x0;
 
 			return header;
 		}
 
-		public override void DecodePixels(ImGearRasterPage page, ImageStream stream, BaseStreamHeader header)
+		public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
 		{
 			IrcHeader compHdr = (IrcHeader)header; 
 
 			// ImgOffset is absolute but the seek is relative, so it subtracts the position
 			// DecodeHeader recorded after reading the header. This assumes the stream is still at
 			// that position when pixels are decoded.
-			stream.Seek(compHdr.commonHeader.ImgOffset - compHdr.commonHeader.CurrOffset, IGSeekOrigin.Current);
+			stream.Seek(compHdr.commonHeader.ImgOffset - compHdr.commonHeader.CurrOffset, IGSeekOrigin.CURRENT);
 
 			FaxDecoder decoder = new FaxDecoder(false, false);
 			decoder.DecodeG4(stream, 0, page.DIB, compHdr.commonHeader.Height, 0);
@@ -125,7 +125,7 @@ namespace ImageFormats
 		
 #endregion 
 	
-		public override bool CanBeDetected(ImageStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			// The length is checked first so that a short stream is reported as undetected and the
 			// Read never runs past the end.
@@ -133,24 +133,24 @@ namespace ImageFormats
 				return false;
 			// The file is recognised only when its first 8 bytes are the exact ASCII text
 			// "IRCIMAGE".
-			byte[] buff_source = stream.Read(8);
-			if (AsciiConverter.GetStringFromByteArray(8, buff_source, 0) == "IRCIMAGE")
+			byte[] buff_source = stream.ReadBytes(8);
+			if (TextCodec.GetDefaultString(8, buff_source, 0) == "IRCIMAGE")
 				return true;
 			return false;
 		}
 
-		public override FormatOptionsBase GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			return new IrcOptions();
 		}
 
-		public override ImGearRasterPage CreatePage(BaseStreamHeader header)
+		public override ImGearRasterPage CreatePage(FormatInfoBase header)
 		{
 			IrcHeader td = (IrcHeader)header;
 
 			// The page has one channel of 1 bit, matching the two-colour G4 data.
 			ImGearRasterPage page = new ImGearRasterPage(td.commonHeader.Width, td.commonHeader.Height,
-				new ImGearColorSpace(ImGearColorSpaceIDs.IG_CS_BINARY), new int[] {1}, false);
+				new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), new int[] {1}, false);
 
 			page.DIB.ImageResolution = td.commonHeader.Res;
 			return page;
@@ -158,25 +158,25 @@ namespace ImageFormats
 
 		#region Compression methods
 
-		public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum,
+		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum,
 			ImGearCompressions compression, ImGearSavingModes saveMode,
-			ImGearSaveOptions saveOptions, FormatOptionsBase frmtOptions)
+			ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
 			
 		}
 
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, FormatOptionsBase frmtOptions,
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions,
 			ImGearCompressions compression, ImGearSaveOptions saveOptions,
 			bool allocateBuffers)
 		{
 
 			ArrayList colorSpaces = new ArrayList();
-			colorSpaces.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.IG_CS_CMYK, 1, 0, null));
+			colorSpaces.Add(new PixelFormat(ImGearColorSpaceIDs.CMYK, 1, 0, null));
 
 			//
-			// Calling common helper method for filling SavingParams structure
+			// Calling common helper method for filling ConversionResult structure
 			//
-			SavingParams compParams = SavingParamsBuilder.CalculateSavingParams(page,
+			ConversionResult compParams = RasterConversion.PrepareForSave(page,
 				colorSpaces, saveOptions, allocateBuffers);
 
 			return compParams;
@@ -184,13 +184,13 @@ namespace ImageFormats
 		#endregion
 		#endregion
 
-		public class IrcHeader : BaseStreamHeader
+		public partial class IrcHeader : FormatInfoBase
 		{
 			public override ImGearCompressions CommonCompression
 			{
 				get
 				{
-					return ImGearCompressions.IG_COMPRESSION_CCITT_G4;
+					return ImGearCompressions.CCITT_G4;
 				}
 			}
 
@@ -199,7 +199,7 @@ namespace ImageFormats
 			}
 		}
 
-		public class IrcOptions : FormatOptionsBase
+		public class IrcOptions : Codecs.FormatOptions
 		{
 			public IrcOptions()
 			{

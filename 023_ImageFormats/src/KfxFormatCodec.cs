@@ -1,6 +1,6 @@
 using System.Collections;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using ImageGear.Core;
 using ImageGear.Formats;
 
@@ -9,11 +9,11 @@ namespace ImageFormats;
 
 internal partial class KfxFormatCodec : RasterFormatBase
 {
-  public KfxFormatCodec() => this.p();
+  public KfxFormatCodec() => this.RegisterFormat();
 
-  public override int GetPageCount(ImageStream stream, FormatOptionsBase frmtOptions) => 1;
+  public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions) => 1;
 
-  public override void DecodePixels(ImGearRasterPage page, ImageStream stream, FormatHeaderBase header)
+  public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
   {
     KfxHeader kfxHeader = (KfxHeader) header;
     if (kfxHeader.fh.Doffset != 0)
@@ -35,11 +35,11 @@ internal partial class KfxFormatCodec : RasterFormatBase
     }
   }
 
-  public override FormatHeaderBase DecodeHeader(
-    ImageStream stream,
+  public override FormatInfoBase DecodeHeader(
+    EndianStream stream,
     int pageNum,
     bool readMetaData,
-    FormatOptionsBase frmtOptions)
+    Codecs.FormatOptions frmtOptions)
   {
     stream.a((IGByteOrder) 0);
     KfxHeader unHdr = new KfxHeader();
@@ -107,21 +107,21 @@ internal partial class KfxFormatCodec : RasterFormatBase
       unHdr.a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 32 /*0x20*/, 1924, (object) unHdr.fh.Doffset, (ImGearNativeDataTypes) 6, false));
       unHdr.a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 32 /*0x20*/, 1925, (object) unHdr.fh.Dlen, (ImGearNativeDataTypes) 6, false));
     }
-    return (FormatHeaderBase) unHdr;
+    return (FormatInfoBase) unHdr;
   }
 
-  public override SavingParams PrepareSavingParams(
+  public override ConversionResult PrepareSavingParams(
     ImGearRasterPage page,
-    FormatOptionsBase frmtOptions,
+    Codecs.FormatOptions frmtOptions,
     ImGearCompressions compression,
     ImGearSaveOptions saveOptions,
     bool allocateBuffers)
   {
-    SavingParams preparedSaveParams = SavingParamsBuilder.a((ImGearPage) page, new ArrayList(), saveOptions, allocateBuffers);
+    ConversionResult preparedSaveParams = SavingParamsBuilder.a((ImGearPage) page, new ArrayList(), saveOptions, allocateBuffers);
     return preparedSaveParams;
   }
 
-  public override bool CanBeDetected(ImageStream stream)
+  public override bool CanBeDetected(EndianStream stream)
   {
     if (!stream.CheckLength(3L))
       return false;
@@ -129,9 +129,9 @@ internal partial class KfxFormatCodec : RasterFormatBase
     return AsciiConverter.a(3, signature, 0) == ".KF";
   }
 
-  public override FormatOptionsBase GetOptions() => (FormatOptionsBase) new KfxFormatOptions();
+  public override Codecs.FormatOptions GetOptions() => (Codecs.FormatOptions) new KfxFormatOptions();
 
-  public override ImGearRasterPage CreatePage(FormatHeaderBase header)
+  public override ImGearRasterPage CreatePage(FormatInfoBase header)
   {
     KfxHeader kfxHeader = (KfxHeader) header;
     int[] her = new int[1]{ 1 };
@@ -147,21 +147,21 @@ internal partial class KfxFormatCodec : RasterFormatBase
 
   public override void WritePage(
     ImGearRasterPage page,
-    ImageStream stream,
+    EndianStream stream,
     int pageNum,
     ImGearCompressions compression,
     ImGearSavingModes saveMode,
     ImGearSaveOptions saveOptions,
-    FormatOptionsBase frmtOptions)
+    Codecs.FormatOptions frmtOptions)
   {
   }
 
-  public partial class KfxHeader : FormatHeaderBase
+  public partial class KfxHeader : FormatInfoBase
   {
     public override ImGearCompressions CommonCompression => (ImGearCompressions) 4;
   }
 
-  public class KfxFormatOptions : FormatOptionsBase
+  public class KfxFormatOptions : Codecs.FormatOptions
   {
   }
 }

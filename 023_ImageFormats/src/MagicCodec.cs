@@ -1,11 +1,11 @@
 namespace ImageFormats;
 
-internal partial class MagicCodec : global::c.RasterFormatBase
+internal partial class MagicCodec : RasterFormatBase
 {
 	/// <summary>
 	/// Saving parameters are delegated entirely to the PCX codec, since each page is stored as PCX.
 	/// </summary>
-	public override global::c.SavingParams PrepareSavingParams(ImageGear.Core.ImGearRasterPage page, global::c.__n5feceb66ffc86f38d952786c frmtOptions, ImageGear.Formats.ImGearCompressions compression, ImageGear.Formats.ImGearSaveOptions saveOptions, bool allocateBuffers)
+	public override ConversionResult PrepareSavingParams(ImageGear.Core.ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImageGear.Formats.ImGearCompressions compression, ImageGear.Formats.ImGearSaveOptions saveOptions, bool allocateBuffers)
 	{
 		PcxCodec pcx = new PcxCodec();
 		return pcx.PrepareSavingParams(page, frmtOptions, compression, saveOptions, allocateBuffers);
@@ -13,28 +13,28 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 
 	public MagicCodec()
 	{
-		p();
+		RegisterFormat();
 	}
 
-	public override global::c.__nef2d127de37b942baad06145 DecodeDocumentHeader(global::b.ImageStream stream, bool readMetaData, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+	public override PageCollectionBase DecodeDocumentHeader(EndianStream stream, bool readMetaData, Codecs.FormatOptions frmtOptions)
 	{
 		MetadataHeader header = new MetadataHeader();
 		header.ReadMetadata(stream);
 		return header;
 	}
 
-	public override global::c.__n5feceb66ffc86f38d952786c GetOptions()
+	public override Codecs.FormatOptions GetOptions()
 	{
 		MagicOptions options = new MagicOptions();
 		return options;
 	}
 
-	public override int GetPageCount(global::b.ImageStream Stream, global::c.__n5feceb66ffc86f38d952786c FrmtOptions)
+	public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 	{
 		int num = 0;
 		// Skips the 4-byte magic; pages are counted as leading nonzero table entries, stopping at
 		// the first zero.
-		Stream.Seek(4L, ImageGear.Core.IGSeekOrigin.Begin);
+		Stream.Seek(4L, ImageGear.Core.IGSeekOrigin.BEGIN);
 		for (int i = 0; i < 1024; i++)
 		{
 			if ((uint)Stream.b9() <= 0u)
@@ -51,7 +51,7 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 		return num;
 	}
 
-	private void WritePageTable(ImageGear.Core.ImGearRasterPage _, global::b.ImageStream astream, ImageGear.Formats.ImGearSavingModes saveMode)
+	private void WritePageTable(ImageGear.Core.ImGearRasterPage _, EndianStream astream, ImageGear.Formats.ImGearSavingModes saveMode)
 	{
 		PageIndex index = new PageIndex();
 		int num = 0;
@@ -77,7 +77,7 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 			}
 			catch (System.IO.EndOfStreamException)
 			{
-				ImageGear.Core.ImGearWarning.a(ImageGear.Core.ImGearErrorCodes.ErrorOutOfData, "Unexpected end of stream.");
+				ImageGear.Core.ImGearWarning.a(ImageGear.Core.ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "Unexpected end of stream.");
 			}
 		}
 		index.Magic = 987654321u;
@@ -91,14 +91,14 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 		else if (saveMode == ImageGear.Formats.ImGearSavingModes.APPEND)
 		{
 			index.PageCount = num + 1;
-			astream.Seek(0L, ImageGear.Core.IGSeekOrigin.End);
+			astream.Seek(0L, ImageGear.Core.IGSeekOrigin.END);
 			// The new page's offset is the current end of file, so the PCX data written next lands
 			// exactly where the table says it starts.
 			index.Offsets[num] = (uint)astream.Position;
 		}
 		// The whole table is rewritten from the start, including entries loaded from the existing
 		// file, so earlier pages keep their offsets.
-		astream.Seek(0L, ImageGear.Core.IGSeekOrigin.Begin);
+		astream.Seek(0L, ImageGear.Core.IGSeekOrigin.BEGIN);
 		astream.be((int)index.Magic);
 		for (num = 0; num < 1024; num++)
 		{
@@ -108,25 +108,25 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 		// after the header rewrite.
 		if (saveMode == ImageGear.Formats.ImGearSavingModes.APPEND)
 		{
-			astream.Seek(0L, ImageGear.Core.IGSeekOrigin.End);
+			astream.Seek(0L, ImageGear.Core.IGSeekOrigin.END);
 		}
 	}
 
-	public override void WritePage(ImageGear.Core.ImGearRasterPage Page, global::b.ImageStream Stream, int PageNum, ImageGear.Formats.ImGearCompressions Compression, ImageGear.Formats.ImGearSavingModes SaveMode, ImageGear.Formats.ImGearSaveOptions saveOptions, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+	public override void WritePage(ImageGear.Core.ImGearRasterPage Page, EndianStream Stream, int PageNum, ImageGear.Formats.ImGearCompressions Compression, ImageGear.Formats.ImGearSavingModes SaveMode, ImageGear.Formats.ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 	{
 		_ = Page.DIB;
 		// The table is little-endian; the byte order must be set before WritePageTable reads or
 		// writes offsets.
-		Stream.a(ImageGear.Core.IGByteOrder.Little);
+		Stream.a(ImageGear.Core.IGByteOrder.LITTLE_ENDIAN);
 		WritePageTable(Page, Stream, SaveMode);
 		PcxCodec pcx = new PcxCodec();
 		pcx.WritePage(Page, Stream, PageNum, Compression, SaveMode, saveOptions, null);
 	}
 
-	public override global::c.__n4e07408562bedb8b60ce05c1 DecodeHeader(global::b.ImageStream igStream, int PageNum, bool ReadMetaData, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+	public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 	{
 		PageIndex index = new PageIndex();
-		igStream.Seek(0L, ImageGear.Core.IGSeekOrigin.Begin);
+		igStream.Seek(0L, ImageGear.Core.IGSeekOrigin.BEGIN);
 		index.Magic = (uint)igStream.b9();
 		index.PageCount = 0;
 		for (int i = 0; i < 1024; i++)
@@ -153,7 +153,7 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 		// and CreatePage then dereference.
 		if (PageNum < index.PageCount)
 		{
-			igStream.Seek(index.Offsets[PageNum], ImageGear.Core.IGSeekOrigin.Begin);
+			igStream.Seek(index.Offsets[PageNum], ImageGear.Core.IGSeekOrigin.BEGIN);
 			long position = default(long);
 			if (PageNum < index.PageCount - 1)
 			{
@@ -162,9 +162,9 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 			else
 			{
 				position = igStream.Position;
-				igStream.Seek(0L, ImageGear.Core.IGSeekOrigin.End);
+				igStream.Seek(0L, ImageGear.Core.IGSeekOrigin.END);
 				_ = igStream.Position;
-				igStream.Seek(position, ImageGear.Core.IGSeekOrigin.Begin);
+				igStream.Seek(position, ImageGear.Core.IGSeekOrigin.BEGIN);
 			}
 			PcxCodec pcx = new PcxCodec();
 			index.Codec = pcx;
@@ -173,10 +173,10 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 		return index;
 	}
 
-	public override bool CanBeDetected(global::b.ImageStream igStream)
+	public override bool CanBeDetected(EndianStream igStream)
 	{
-		igStream.a(ImageGear.Core.IGByteOrder.Little);
-		igStream.Seek(0L, ImageGear.Core.IGSeekOrigin.Begin);
+		igStream.a(ImageGear.Core.IGByteOrder.LITTLE_ENDIAN);
+		igStream.Seek(0L, ImageGear.Core.IGSeekOrigin.BEGIN);
 		// Files shorter than 4 bytes cannot hold the magic and are rejected before reading.
 		if (!igStream.CheckLength(4L))
 		{
@@ -190,13 +190,13 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 		return false;
 	}
 
-	public override void DecodePixels(ImageGear.Core.ImGearRasterPage igPage, global::b.ImageStream igStream, global::c.__n4e07408562bedb8b60ce05c1 UniHdr)
+	public override void DecodePixels(ImageGear.Core.ImGearRasterPage igPage, EndianStream igStream, FormatInfoBase UniHdr)
 	{
 		PageIndex index = (PageIndex)UniHdr;
 		index.Codec.DecodePixels(igPage, igStream, index.Header);
 	}
 
-	public override ImageGear.Core.ImGearRasterPage CreatePage(global::c.__n4e07408562bedb8b60ce05c1 formatHeader)
+	public override ImageGear.Core.ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 	{
 		PageIndex index = (PageIndex)formatHeader;
 		ImageGear.Core.ImGearRasterPage result = null;
@@ -205,7 +205,7 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 		return result;
 	}
 
-	private partial class PageIndex : global::c.__n4e07408562bedb8b60ce05c1
+	private partial class PageIndex : FormatInfoBase
 	{
 		public override ImageGear.Formats.ImGearCompressions CommonCompression => Header.CommonCompression;
 
@@ -215,12 +215,12 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 		}
 	}
 
-	private class MetadataHeader : global::c.__nef2d127de37b942baad06145
+	private class MetadataHeader : PageCollectionBase
 	{
-		public void ReadMetadata(global::b.ImageStream e)
+		public void ReadMetadata(EndianStream e)
 		{
-			e.a(ImageGear.Core.IGByteOrder.Little);
-			e.Seek(0L, ImageGear.Core.IGSeekOrigin.Begin);
+			e.a(ImageGear.Core.IGByteOrder.LITTLE_ENDIAN);
+			e.Seek(0L, ImageGear.Core.IGSeekOrigin.BEGIN);
 			this.a = (uint)e.b9();
 			int[] array = new int[1024];
 			for (og = 0u; og < 1024; og++)
@@ -241,12 +241,12 @@ internal partial class MagicCodec : global::c.RasterFormatBase
 			base.a(new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.UserData, 4));
 			// Tag 500 holds the magic and tag 501 the full 1024-slot offset array, including
 			// trailing zeros.
-			base.a().Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.UserData, 500, this.a, ImageGear.Formats.ImGearNativeDataTypes.IG_DATA_INT32_U, setRawData: true));
-			base.a().Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.UserData, 501, array, ImageGear.Formats.ImGearNativeDataTypes.IG_DATA_INT32_U, setRawData: true));
+			base.a().Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.UserData, 500, this.a, ImageGear.Formats.ImGearNativeDataTypes.UINT32, setRawData: true));
+			base.a().Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.UserData, 501, array, ImageGear.Formats.ImGearNativeDataTypes.UINT32, setRawData: true));
 		}
 	}
 
-	public class MagicOptions : global::c.__n5feceb66ffc86f38d952786c
+	public class MagicOptions : Codecs.FormatOptions
 	{
 	}
 }

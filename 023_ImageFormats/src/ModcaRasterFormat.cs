@@ -1,5 +1,5 @@
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using ImageGear.Core;
 using ImageGear.Formats;
 
@@ -7,7 +7,7 @@ namespace ImageFormats
 {
     internal partial class ModcaRasterFormat : RasterFormatBase
     {
-        public partial class ModcaPageHeader : __n4e07408562bedb8b60ce05c1
+        public partial class ModcaPageHeader : FormatInfoBase
         {
             public ModcaPageHeader()
             {
@@ -17,13 +17,13 @@ namespace ImageFormats
             public override ImGearCompressions CommonCompression => this.IOCAHeader.CommonCompression;
         }
 
-        public class ModcaDocumentHeader : __nef2d127de37b942baad06145
+        public class ModcaDocumentHeader : PageCollectionBase
         {
-            public void Read(ImageStream stream)
+            public void Read(EndianStream stream)
             {
                 System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
-                stream.Seek(0L, IGSeekOrigin.Begin);
-                stream.a(IGByteOrder.BigEndian);
+                stream.Seek(0L, IGSeekOrigin.BEGIN);
+                stream.a(IGByteOrder.BIG_ENDIAN);
                 ModcaPageHeader pageHeader = new ModcaPageHeader();
                 MODCAMarkers marker;
                 ushort segmentLength;
@@ -41,11 +41,11 @@ namespace ImageFormats
                         if (marker == MODCAMarkers.BEGIN_IMAGE_BIM)
                         {
                             arrayList.Add((int)stream.Position);
-                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.CURRENT);
                         }
                         else
                         {
-                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.CURRENT);
                         }
                     }
                 }
@@ -57,7 +57,7 @@ namespace ImageFormats
                 {
                     this.a[i] = (int)arrayList[i];
                 }
-                stream.Seek(0L, IGSeekOrigin.Begin);
+                stream.Seek(0L, IGSeekOrigin.BEGIN);
             }
 
             public void GetMetadata()
@@ -66,19 +66,19 @@ namespace ImageFormats
             }
         }
 
-        public class ModcaFormatOptions : __n5feceb66ffc86f38d952786c
+        public class ModcaFormatOptions : Codecs.FormatOptions
         {
         }
 
         public ModcaRasterFormat()
         {
-            this.p();
+            this.RegisterFormat();
         }
 
-        public override int GetPageCount(ImageStream stream, __n5feceb66ffc86f38d952786c frmtOptions)
+        public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
         {
             int pageCount = 0;
-            stream.a(IGByteOrder.BigEndian);
+            stream.a(IGByteOrder.BIG_ENDIAN);
             ModcaPageHeader header = new ModcaPageHeader();
             try
             {
@@ -95,10 +95,10 @@ namespace ImageFormats
                     {
                         case MODCAMarkers.BEGIN_IMAGE_BIM:
                             pageCount++;
-                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.CURRENT);
                             break;
                         default:
-                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.CURRENT);
                             break;
                     }
                 }
@@ -109,7 +109,7 @@ namespace ImageFormats
             return pageCount;
         }
 
-        public override void DecodePixels(ImGearRasterPage page, ImageStream stream, __n4e07408562bedb8b60ce05c1 header)
+        public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
         {
             ModcaPageHeader obj = (ModcaPageHeader)header;
             _ = ((ImGearPage)page).DIB;
@@ -118,7 +118,7 @@ namespace ImageFormats
                 case 128:
                 {
                     FaxDecoder decoder = new FaxDecoder(obj.fh.BitOrder == 1, false);
-                    stream.Seek(-4L, IGSeekOrigin.Current);
+                    stream.Seek(-4L, IGSeekOrigin.CURRENT);
                     ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
                     decoder.DecodeG31d(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0, false, false, false);
                     break;
@@ -126,7 +126,7 @@ namespace ImageFormats
                 case 129:
                 {
                     FaxDecoder decoder = new FaxDecoder(obj.fh.BitOrder == 1, false);
-                    stream.Seek(-4L, IGSeekOrigin.Current);
+                    stream.Seek(-4L, IGSeekOrigin.CURRENT);
                     ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
                     decoder.DecodeG32d(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0);
                     break;
@@ -135,47 +135,47 @@ namespace ImageFormats
                 {
                     bool flag = ((obj.IOCAHeader.fh.FillOrder != 1) ? true : false);
                     FaxDecoder decoder = new FaxDecoder(flag, false);
-                    stream.Seek(-4L, IGSeekOrigin.Current);
+                    stream.Seek(-4L, IGSeekOrigin.CURRENT);
                     ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
                     decoder.DecodeG4(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0);
                     break;
                 }
                 case 131:
-                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "JPEG compression is not supported for IOCA and MO:DCA files.");
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "JPEG compression is not supported for IOCA and MO:DCA files.");
                     break;
                 case 1:
                 {
                     FaxDecoder decoder = new FaxDecoder(obj.fh.BitOrder == 1, false);
-                    stream.Seek(-4L, IGSeekOrigin.Current);
+                    stream.Seek(-4L, IGSeekOrigin.CURRENT);
                     ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
                     decoder.DecodeG4MMR(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0);
                     break;
                 }
                 case 3:
-                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "This compression is not supported for IOCA and MO:DCA files.");
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "This compression is not supported for IOCA and MO:DCA files.");
                     break;
                 case 6:
-                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "Run Length compression is not supported for IOCA and MO:DCA files.");
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Run Length compression is not supported for IOCA and MO:DCA files.");
                     break;
                 case 8:
-                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "ABIC (bilevel Q-coder) compression is not supported for IOCA and MO:DCA files.");
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "ABIC (bilevel Q-coder) compression is not supported for IOCA and MO:DCA files.");
                     break;
                 case 10:
-                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "ABIC Grey compression is not supported for IOCA and MO:DCA files.");
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "ABIC Grey compression is not supported for IOCA and MO:DCA files.");
                     break;
                 case 11:
-                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "Color Compression for OS/2 is not supported for IOCA and MO:DCA files.");
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Color Compression for OS/2 is not supported for IOCA and MO:DCA files.");
                     break;
                 default:
-                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "ABIC compression is  not supported for IOCA and MO:DCA files.");
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "ABIC compression is  not supported for IOCA and MO:DCA files.");
                     break;
             }
         }
 
-        internal bool IsModcaFile(ImageStream stream)
+        internal bool IsModcaFile(EndianStream stream)
         {
-            stream.Seek(0L, IGSeekOrigin.Begin);
-            stream.a(IGByteOrder.BigEndian);
+            stream.Seek(0L, IGSeekOrigin.BEGIN);
+            stream.a(IGByteOrder.BIG_ENDIAN);
             ModcaPageHeader header = new ModcaPageHeader();
             try
             {
@@ -194,7 +194,7 @@ namespace ImageFormats
                         case MODCAMarkers.IMAGE_PICTURE_DATA_IPD:
                             return true;
                         default:
-                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.CURRENT);
                             break;
                     }
                 }
@@ -205,7 +205,7 @@ namespace ImageFormats
             return false;
         }
 
-        public override __nef2d127de37b942baad06145 DecodeDocumentHeader(ImageStream stream, bool readMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+        public override PageCollectionBase DecodeDocumentHeader(EndianStream stream, bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
             ModcaDocumentHeader documentHeader = new ModcaDocumentHeader();
             documentHeader.Read(stream);
@@ -222,17 +222,17 @@ namespace ImageFormats
                 {
                     return default(ImGearResolutionUnits);
                 }
-                return ImGearResolutionUnits.Meters;
+                return ImGearResolutionUnits.METERS;
             }
-            return ImGearResolutionUnits.Inches;
+            return ImGearResolutionUnits.INCHES;
         }
 
-        public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ImageStream stream, int pageNum, bool readMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+        public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
             int pageIndex = -1;
-            stream.a(IGByteOrder.BigEndian);
+            stream.a(IGByteOrder.BIG_ENDIAN);
             ModcaPageHeader header = new ModcaPageHeader();
-            stream.Seek(0L, IGSeekOrigin.Begin);
+            stream.Seek(0L, IGSeekOrigin.BEGIN);
             bool searching = true;
             while (true)
             {
@@ -241,13 +241,13 @@ namespace ImageFormats
                 stream.a();
                 if (segmentLength < 8)
                 {
-                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "Invalid segment length in MO:DCA file.");
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid segment length in MO:DCA file.");
                 }
                 switch (marker)
                 {
                     case MODCAMarkers.BEGIN_IMAGE_BIM:
                         pageIndex++;
-                        stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                        stream.Seek(segmentLength - 8, IGSeekOrigin.CURRENT);
                         break;
                     case MODCAMarkers.IMAGE_PICTURE_DATA_IPD:
                         if (pageNum == 0)
@@ -261,13 +261,13 @@ namespace ImageFormats
                         }
                         else if (pageIndex < pageNum)
                         {
-                            stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                            stream.Seek(segmentLength - 8, IGSeekOrigin.CURRENT);
                         }
                         break;
                     case MODCAMarkers.IMAGE_DATA_DESCRIPTOR_IDD:
                         if (segmentLength < 17)
                         {
-                            ImGearException.ThrowError(ImGearErrorCodes.UnsupportedRasterFormat, "Invalid segment length in MO:DCA file.");
+                            ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid segment length in MO:DCA file.");
                         }
                         header.fh.SizeUnits = stream.ReadByte();
                         header.fh.XRes = stream.a();
@@ -279,10 +279,10 @@ namespace ImageFormats
                         header.fh.Res.YNumerator = (int)header.fh.YRes;
                         header.fh.Res.YDenominator = 1;
                         header.fh.Res.Units = this.ToResolutionUnits(header.fh.SizeUnits);
-                        stream.Seek(segmentLength - 17, IGSeekOrigin.Current);
+                        stream.Seek(segmentLength - 17, IGSeekOrigin.CURRENT);
                         break;
                     default:
-                        stream.Seek(segmentLength - 8, IGSeekOrigin.Current);
+                        stream.Seek(segmentLength - 8, IGSeekOrigin.CURRENT);
                         break;
                 }
                 if (!searching)
@@ -310,28 +310,28 @@ namespace ImageFormats
             if (readMetaData)
             {
                 header.a(new ImGearMetadataTree(ImGearMetadataFormats.MODCAIOCA, 6));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1001, header.IOCAHeader.fh.Width, ImGearNativeDataTypes.SInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1002, header.IOCAHeader.fh.Height, ImGearNativeDataTypes.SInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1003, header.IOCAHeader.fh.IdeSize, ImGearNativeDataTypes.SInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1004, header.fh.XRes, ImGearNativeDataTypes.SInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1005, header.fh.YRes, ImGearNativeDataTypes.SInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1006, header.IOCAHeader.fh.BitOrder, ImGearNativeDataTypes.UInt16, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1007, header.fh.SizeUnits, ImGearNativeDataTypes.UInt16, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1008, header.IOCAHeader.fh.CompressionType, ImGearNativeDataTypes.UInt16, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1009, header.IOCAHeader.fh.FillOrder, ImGearNativeDataTypes.SInt32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1001, header.IOCAHeader.fh.Width, ImGearNativeDataTypes.INT32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1002, header.IOCAHeader.fh.Height, ImGearNativeDataTypes.INT32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1003, header.IOCAHeader.fh.IdeSize, ImGearNativeDataTypes.INT32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1004, header.fh.XRes, ImGearNativeDataTypes.INT32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1005, header.fh.YRes, ImGearNativeDataTypes.INT32, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1006, header.IOCAHeader.fh.BitOrder, ImGearNativeDataTypes.UINT16, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1007, header.fh.SizeUnits, ImGearNativeDataTypes.UINT16, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1008, header.IOCAHeader.fh.CompressionType, ImGearNativeDataTypes.UINT16, false));
+                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1009, header.IOCAHeader.fh.FillOrder, ImGearNativeDataTypes.INT32, false));
             }
             return header;
         }
 
-        public override SavingParams PrepareSavingParams(ImGearRasterPage page, __n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+        public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
             System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
-            arrayList.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.Monochrome, 1, 0, null));
-            SavingParams result = SavingParamsBuilder.a(page, arrayList, saveOptions, allocateBuffers);
+            arrayList.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
+            ConversionResult result = SavingParamsBuilder.a(page, arrayList, saveOptions, allocateBuffers);
             return result;
         }
 
-        public override bool CanBeDetected(ImageStream stream)
+        public override bool CanBeDetected(EndianStream stream)
         {
             if (!stream.CheckLength(5L))
             {
@@ -345,13 +345,13 @@ namespace ImageFormats
             return false;
         }
 
-        public override __n5feceb66ffc86f38d952786c GetOptions()
+        public override Codecs.FormatOptions GetOptions()
         {
             ModcaFormatOptions options = new ModcaFormatOptions();
             return options;
         }
 
-        public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 header)
+        public override ImGearRasterPage CreatePage(FormatInfoBase header)
         {
             ModcaPageHeader obj = (ModcaPageHeader)header;
             ImGearRasterPage imGearRasterPage = new ImGearRasterPage((int)obj.fh.Width, (int)obj.fh.Height, new ImGearColorSpace(ImGearColorSpaceIDs.I), new int[1] { 1 }, false);

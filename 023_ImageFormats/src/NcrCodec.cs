@@ -4,8 +4,8 @@ namespace ImageFormats
     using System.Collections;
     using ImageGear.Core;
     using ImageGear.Formats;
-    using b;
-    using c;
+    using App.Metadata;
+    using Codecs;
 
     internal partial class NcrCodec : RasterFormatBase
     {
@@ -17,12 +17,12 @@ namespace ImageFormats
         /// <summary>
         /// The format holds a single page, so the count is 1 without reading the stream.
         /// </summary>
-        public override int GetPageCount(ImageStream stream, FormatOptions frmtOptions)
+        public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
         {
             return 1;
         }
 
-        private void Bpp1Reading(ImGearRasterPage Page, ImageStream stream, NcrPageHeader Header)
+        private void Bpp1Reading(ImGearRasterPage Page, EndianStream stream, NcrPageHeader Header)
         {
             int Width = 0;
             int[] RealBuffer = BitLineConverter.NewIntArray(Page.DIB.Width);
@@ -64,7 +64,7 @@ namespace ImageFormats
             return (((iSizePixel * iBitCount) + 31) & (~31)) >> 3;
         }
 
-        private void Bpp4Reading(ImGearRasterPage Page, ImageStream stream, NcrPageHeader Header)
+        private void Bpp4Reading(ImGearRasterPage Page, EndianStream stream, NcrPageHeader Header)
         {
             int Width = 0;
             // Two 4-bit pixels share a byte, so odd widths round up, for example 5 pixels need 3
@@ -98,7 +98,7 @@ namespace ImageFormats
             }
         }
 
-        private void Bpp8Reading(ImGearRasterPage Page, ImageStream stream, NcrPageHeader Header)
+        private void Bpp8Reading(ImGearRasterPage Page, EndianStream stream, NcrPageHeader Header)
         {
             int Width = Page.DIB.Width;
             for (int Row = 0; Row < Page.DIB.Height; Row++)
@@ -118,7 +118,7 @@ namespace ImageFormats
             }
         }
 
-        private void Bpp24Reading(ImGearRasterPage Page, ImageStream stream, NcrPageHeader Header)
+        private void Bpp24Reading(ImGearRasterPage Page, EndianStream stream, NcrPageHeader Header)
         {
             // Three bytes per pixel, for example 100 pixels give 300 bytes per row, with no
             // padding between rows.
@@ -140,7 +140,7 @@ namespace ImageFormats
             }
         }
 
-        private void RawReading(ImGearRasterPage Page, ImageStream stream, NcrPageHeader Header)
+        private void RawReading(ImGearRasterPage Page, EndianStream stream, NcrPageHeader Header)
         {
             RowDecoderDelegate Reading = null;
             // Only 1, 4, 8 and 24 bpp can be read uncompressed; any other depth raises
@@ -173,7 +173,7 @@ namespace ImageFormats
 
                 default:
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.InvalidDIBBpp, "Invalid bpp.", (int)ImGearErrorSource.NCRCodec, Page.DIB.BitDepth); break;
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_BITCOUNT_FOR_FORMAT, "Invalid bpp.", (int)ImGearErrorSource.NCRCodec, Page.DIB.BitDepth); break;
                     }
             }
             // Reading stays null only on the default branch, after ThrowError has been called.
@@ -183,7 +183,7 @@ namespace ImageFormats
             }
         }
 
-        public override void DecodePixels(ImGearRasterPage page, ImageStream stream, ImageHeader header)
+        public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
         {
             NcrPageHeader NCRHdr = (NcrPageHeader)header;
             var DIB = page.DIB;
@@ -197,13 +197,13 @@ namespace ImageFormats
 
                 case (int)NCRDataFormat.Pak:
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.UnsupportedType, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
                         break;
                     }
 
                 case (int)NCRDataFormat.Afex:
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.UnsupportedType, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
                         break;
                     }
 
@@ -222,31 +222,31 @@ namespace ImageFormats
 
                 case (int)NCRDataFormat.Lzw:
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.UnsupportedType, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
                         break;
                     }
 
                 case (int)NCRDataFormat.Huffbyte:
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.UnsupportedType, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
                         break;
                     }
 
                 case (int)NCRDataFormat.RnL:
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.UnsupportedType, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
                         break;
                     }
 
                 case (int)NCRDataFormat.DCT:
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.UnsupportedType, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE, "This data format is not supported.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
                         break;
                     }
 
                 default:
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.InvalidFormatFile, "Invalid compression.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid compression.", (int)ImGearErrorSource.NCRCodec, (int)NCRHdr.ncrh.DataFormat);
                         break;
                     }
             }
@@ -274,16 +274,16 @@ namespace ImageFormats
             }
         }
 
-        public override ImageHeader DecodeHeader(ImageStream stream, int pageNum, bool readMetaData, FormatOptions frmtOptions)
+        public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
-            stream.SetByteOrder(IGByteOrder.IG_BYTE_ORDER_LSB_FIRST);
+            stream.SetByteOrder(IGByteOrder.LITTLE_ENDIAN);
             NcrPageHeader NCRHdr = new NcrPageHeader();
             // Read only from NCRHeader in AFEX structure.
-            stream.Seek(76, IGSeekOrigin.SEEK_CUR);
+            stream.Seek(76, IGSeekOrigin.CURRENT);
             NCRHdr.ncrh.DataEndian = stream.ReadInt16();
             // This is -58 because 76 forward plus the 2 bytes just read, minus 58, leaves the
             // stream 20 bytes past where it started.
-            stream.Seek(-58, IGSeekOrigin.SEEK_CUR);
+            stream.Seek(-58, IGSeekOrigin.CURRENT);
             NCRHdr.ncrh.DataFormat = (ushort)stream.ReadInt16();
             NCRHdr.ncrh.Options = stream.ReadInt16();
             NCRHdr.ncrh.Encryption = stream.ReadInt16();
@@ -301,7 +301,7 @@ namespace ImageFormats
             NCRHdr.ncrh.Orient = stream.ReadInt16();
             NCRHdr.ncrh.PMI = stream.ReadInt16();
             // Skips two bytes, so FillOrder is read 4 bytes after Orient, not 2.
-            stream.Seek(2, IGSeekOrigin.SEEK_CUR);
+            stream.Seek(2, IGSeekOrigin.CURRENT);
             NCRHdr.ncrh.FillOrder = stream.ReadInt16();
             NCRHdr.ncrh.Granularity = stream.ReadInt16();
             NCRHdr.ncrh.MinPixValue = (ushort)stream.ReadInt16();
@@ -315,46 +315,46 @@ namespace ImageFormats
             NCRHdr.SetMaxBppLut(ColorTableFactory.StoreBppToMaxBpp((int)NCRHdr.ncrh.StoreBpp));
             if (readMetaData)
             {
-                NCRHdr.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.NCR, (int)ImGearErrorSource.NCRCodec);
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.DataFormat, NCRHdr.ncrh.DataFormat, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.Options, NCRHdr.ncrh.Options, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.Encryption, NCRHdr.ncrh.Encryption, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.Authentication, NCRHdr.ncrh.Authentication, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.AuthMAC, NCRHdr.ncrh.AuthMAC, ImGearNativeDataTypes.DOUBLE, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.DataSize, NCRHdr.ncrh.DataSize, ImGearNativeDataTypes.DOUBLE, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.RealBpp, NCRHdr.ncrh.RealBpp, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.StoreBpp, NCRHdr.ncrh.StoreBpp, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.RealWidth, NCRHdr.ncrh.RealWidth, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.StoreWidth, NCRHdr.ncrh.StoreWidth, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.RealHeight, NCRHdr.ncrh.RealHeight, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.StoreHeight, NCRHdr.ncrh.StoreHeight, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.Orient, NCRHdr.ncrh.Orient, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.PMI, NCRHdr.ncrh.PMI, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.DataEndian, NCRHdr.ncrh.DataEndian, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.FillOrder, NCRHdr.ncrh.FillOrder, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.Granularity, NCRHdr.ncrh.Granularity, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.MinPixValue, NCRHdr.ncrh.MinPixValue, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.MaxPixValue, NCRHdr.ncrh.MaxPixValue, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.xRes, NCRHdr.ncrh.xRes, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.yRes, NCRHdr.ncrh.yRes, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.ResUnit, NCRHdr.ncrh.resUnit, ImGearNativeDataTypes.UINT32, false));
-                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.NCR, (int)NCRMetadataProps.Error, NCRHdr.ncrh.Error, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearNCR, (int)ImGearErrorSource.NCRCodec);
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.DataFormat, NCRHdr.ncrh.DataFormat, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.Options, NCRHdr.ncrh.Options, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.Encryption, NCRHdr.ncrh.Encryption, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.Authentication, NCRHdr.ncrh.Authentication, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.AuthMAC, NCRHdr.ncrh.AuthMAC, ImGearNativeDataTypes.DOUBLE, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.DataSize, NCRHdr.ncrh.DataSize, ImGearNativeDataTypes.DOUBLE, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.RealBpp, NCRHdr.ncrh.RealBpp, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.StoreBpp, NCRHdr.ncrh.StoreBpp, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.RealWidth, NCRHdr.ncrh.RealWidth, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.StoreWidth, NCRHdr.ncrh.StoreWidth, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.RealHeight, NCRHdr.ncrh.RealHeight, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.StoreHeight, NCRHdr.ncrh.StoreHeight, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.Orient, NCRHdr.ncrh.Orient, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.PMI, NCRHdr.ncrh.PMI, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.DataEndian, NCRHdr.ncrh.DataEndian, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.FillOrder, NCRHdr.ncrh.FillOrder, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.Granularity, NCRHdr.ncrh.Granularity, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.MinPixValue, NCRHdr.ncrh.MinPixValue, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.MaxPixValue, NCRHdr.ncrh.MaxPixValue, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.xRes, NCRHdr.ncrh.xRes, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.yRes, NCRHdr.ncrh.yRes, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.ResUnit, NCRHdr.ncrh.resUnit, ImGearNativeDataTypes.UINT32, false));
+                NCRHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearNCR, (int)NCRMetadataProps.Error, NCRHdr.ncrh.Error, ImGearNativeDataTypes.UINT32, false));
             }
             return NCRHdr;
         }
 
-        public override SavingParams PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+        public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
             // The descriptors in this list are handed to the builder as forbidden color spaces for
             // saving.
             ArrayList LutsForbidden = new ArrayList();
-            LutsForbidden.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.INDEXED, 1, 0, null));
-            SavingParams savingParams = SavingParamsBuilder.Get(page, LutsForbidden, saveOptions, allocateBuffers);
+            LutsForbidden.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
+            ConversionResult savingParams = SavingParamsBuilder.Get(page, LutsForbidden, saveOptions, allocateBuffers);
             // SavePage reads palette entry 0 to choose PMI, so a palette is required whenever
             // buffers are allocated.
             if (allocateBuffers && savingParams != null && savingParams.Info.Palette == null)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.PaletteTypeMissmatch, "Palette required for Indexed colorspace.");
+                ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "Palette required for Indexed colorspace.");
             }
 
             return savingParams;
@@ -364,7 +364,7 @@ namespace ImageFormats
         /// Detection consumes the four bytes it reads, so the caller has to reposition the stream
         /// before decoding.
         /// </summary>
-        public override bool CanBeDetected(ImageStream stream)
+        public override bool CanBeDetected(EndianStream stream)
         {
             // Check stream length.
             if (!stream.CheckLength(4))
@@ -377,21 +377,21 @@ namespace ImageFormats
             return (Buffer[0] == 0x6E && Buffer[1] == 0x6E && Buffer[2] == 0x0A && Buffer[3] == 0x00);
         }
 
-        public override FormatOptions GetOptions()
+        public override Codecs.FormatOptions GetOptions()
         {
-            FormatOptions opt = new NcrSaveOptions();
+            Codecs.FormatOptions opt = new NcrSaveOptions();
             return opt;
         }
 
-        public override ImGearRasterPage CreatePage(ImageHeader header)
+        public override ImGearRasterPage CreatePage(FormatInfoBase header)
         {
             NcrPageHeader NCRHdr = (NcrPageHeader)header;
             // The DIB depth comes from StoreBpp, while width and height come from the Real fields.
             int[] Info = { NCRHdr.ncrh.StoreBpp };
-            ImGearRasterPage page = new ImGearRasterPage(NCRHdr.ncrh.RealWidth, NCRHdr.ncrh.RealHeight, new ImGearColorSpace(ImGearColorSpaceIDs.DEFAULT), Info, false);
+            ImGearRasterPage page = new ImGearRasterPage(NCRHdr.ncrh.RealWidth, NCRHdr.ncrh.RealHeight, new ImGearColorSpace(ImGearColorSpaceIDs.NONE), Info, false);
             // The file's resolution fields are taken as pixels per inch with a denominator of 1;
             // resUnit is not consulted.
-            ImGearResolution resDef = new ImGearResolution(ImGearResolutionUnits.PIXELS_PER_INCH);
+            ImGearResolution resDef = new ImGearResolution(ImGearResolutionUnits.INCHES);
             resDef.XNumerator = NCRHdr.ncrh.xRes;
             resDef.YNumerator = NCRHdr.ncrh.yRes;
             resDef.XDenominator = resDef.YDenominator = 1;
@@ -401,13 +401,13 @@ namespace ImageFormats
             return page;
         }
 
-        private void SavePage(ImGearRasterPage page, ImageStream stream, NcrSaveOptions ncropt, SavingParams savingParams, ImGearCompressions compression)
+        private void SavePage(ImGearRasterPage page, EndianStream stream, NcrSaveOptions ncropt, ConversionResult savingParams, ImGearCompressions compression)
         {
             // DEFAULT is mapped to G4 here, because G4 is the only compression this writer
             // accepts.
-            if (compression == ImGearCompressions.DEFAULT)
+            if (compression == ImGearCompressions.AUTO)
             {
-                compression = ImGearCompressions.G4;    // Use G4 by default
+                compression = ImGearCompressions.CCITT_G4;    // Use G4 by default
             }
 
             // default NCR header
@@ -424,9 +424,9 @@ namespace ImageFormats
             HTOP = (uint)0x4A;
             stream.WriteUInt32(HTOP);
             // Choose between NCR data formats
-            if (compression != ImGearCompressions.G4)
+            if (compression != ImGearCompressions.CCITT_G4)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.InvalidFormatFile, "Invalid compression.", (int)ImGearErrorSource.NCRCodec, (int)compression);
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid compression.", (int)ImGearErrorSource.NCRCodec, (int)compression);
             }
 
             NCRHEADER headerInfo = new NCRHEADER();
@@ -474,7 +474,7 @@ namespace ImageFormats
             ImGearResolution IDRes = (ImGearResolution)page.DIB.ImageResolution;
             // The resolution is converted in place on the object returned by the DIB before it is
             // read.
-            IDRes.ConvertUnits(ImGearResolutionUnits.PIXELS_PER_INCH);
+            IDRes.ConvertUnits(ImGearResolutionUnits.INCHES);
             // Integer division truncates, for example 600/2 gives 300; values above 65535 wrap
             // when cast to ushort.
             headerInfo.xRes = (ushort)(IDRes.XNumerator / IDRes.XDenominator);
@@ -489,7 +489,7 @@ namespace ImageFormats
             stream.WriteBytes(headerInfo.AuthDate);
             stream.WriteDouble(headerInfo.AuthMAC);
             // Skips four bytes after AuthMAC; DataSize is never written.
-            stream.Seek(4, IGSeekOrigin.SEEK_CUR);
+            stream.Seek(4, IGSeekOrigin.CURRENT);
             stream.WriteInt16(headerInfo.RealBpp);
             stream.WriteInt16(headerInfo.StoreBpp);
             stream.WriteUInt16(headerInfo.RealWidth);
@@ -510,13 +510,13 @@ namespace ImageFormats
             stream.WriteInt16(headerInfo.Error);
         }
 
-        public partial class NcrPageHeader : ImageHeader
+        public partial class NcrPageHeader : FormatInfoBase
         {
             public override ImGearCompressions CommonCompression
             {
                 get
                 {
-                    ImGearCompressions Result = ImGearCompressions.DEFAULT;
+                    ImGearCompressions Result = ImGearCompressions.AUTO;
                     // Unknown DataFormat values report NONE here, while DecodePixels throws
                     // InvalidFormatFile for them.
                     switch (ncrh.DataFormat)
@@ -524,19 +524,19 @@ namespace ImageFormats
                         case (int)NCRDataFormat.Raw:
                             Result = ImGearCompressions.NONE; break;
                         case (int)NCRDataFormat.Pak:
-                            Result = ImGearCompressions.PACK_BITS; break;
+                            Result = ImGearCompressions.PACKED_BITS; break;
                         case (int)NCRDataFormat.Afex:
                             Result = ImGearCompressions.AFEX; break;
                         case (int)NCRDataFormat.G4:
-                            Result = ImGearCompressions.G4; break;
+                            Result = ImGearCompressions.CCITT_G4; break;
                         case (int)NCRDataFormat.DCT:
                             Result = ImGearCompressions.JPEG; break;
                         case (int)NCRDataFormat.Lzw:
                             Result = ImGearCompressions.LZW; break;
                         case (int)NCRDataFormat.Huffbyte:
-                            Result = ImGearCompressions.BYTE_RL; break;
+                            Result = ImGearCompressions.RLE; break;
                         case (int)NCRDataFormat.RnL:
-                            Result = ImGearCompressions.RnL; break;
+                            Result = ImGearCompressions.RLE; break;
                         default:
                             Result = ImGearCompressions.NONE; break;
                     }
@@ -548,7 +548,7 @@ namespace ImageFormats
             }
         }
 
-        public class NcrSaveOptions : FormatOptions
+        public class NcrSaveOptions : Codecs.FormatOptions
         {
             public NcrSaveOptions()
             {

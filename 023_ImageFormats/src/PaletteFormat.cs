@@ -2,15 +2,15 @@ using System;
 using System.IO;
 
 using ImageGear.Core;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using ImageGear.Formats;
 
 namespace ImageFormats
 {
 	internal partial class PaletteFormat : RasterFormatBase
 	{
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, __n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			//Intentionally return a null here to invoke
 			//the code in WritePage.
@@ -19,11 +19,11 @@ namespace ImageFormats
 
 		public PaletteFormat()
 		{
-			p();
+			RegisterFormat();
 			InitializeFormat();
 		}
 
-		public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			PaletteHeader srcFmtHeader = (PaletteHeader)formatHeader;
 			int[] dummy = new int[1];
@@ -31,14 +31,14 @@ namespace ImageFormats
 			dummy[0] = srcFmtHeader.c;
 			if (srcFmtHeader.i == 1)
 			{
-				page = new ImGearRasterPage((int)srcFmtHeader.g, (int)srcFmtHeader.h, new ImGearColorSpace(ImGearColorSpaceIDs.MONO), dummy, false);
+				page = new ImGearRasterPage((int)srcFmtHeader.g, (int)srcFmtHeader.h, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), dummy, false);
 			}
 			else
 			{
-				page = new ImGearRasterPage((int)srcFmtHeader.g, (int)srcFmtHeader.h, new ImGearColorSpace(ImGearColorSpaceIDs.BW), dummy, false);
+				page = new ImGearRasterPage((int)srcFmtHeader.g, (int)srcFmtHeader.h, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), dummy, false);
 			}
 			ImGearResolution resolution = new ImGearResolution();
-			resolution.Units  = ImGearResolutionUnits.AspectRatio;
+			resolution.Units  = ImGearResolutionUnits.NO_ABS;
 			resolution.XNumerator = resolution.YNumerator = 0;
 			resolution.XDenominator = resolution.YDenominator = 1;
 			page.DIB.ImageResolution = resolution;
@@ -47,7 +47,7 @@ namespace ImageFormats
 			return page;
 		}
 
-		public override bool CanBeDetected(ImageStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			bool success = false;
 			byte[] buffer = new byte[4];
@@ -63,7 +63,7 @@ namespace ImageFormats
 			return success;
 		}
 
-		public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ImageStream stream, int PageNum, bool ReadMetaData, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			stream.a(IGByteOrder.Intel);
 			PaletteHeader UniHdr = new PaletteHeader();
@@ -72,12 +72,12 @@ namespace ImageFormats
 			if (ReadMetaData)
 			{
 				UniHdr.a(new ImGearMetadataTree(ImGearMetadataFormats.MTI, (int)ImGearMetadataFormats.MTI));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.ILEVEL_TAG_ID, UniHdr.nu, ImGearNativeDataTypes.UInt32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.FORMAT_TAG_ID, UniHdr.b, ImGearNativeDataTypes.UInt32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.NUMBITS_TAG_ID, UniHdr.c, ImGearNativeDataTypes.UInt32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.NCOLORS_TAG_ID, UniHdr.d, ImGearNativeDataTypes.UInt32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.COLS_TAG_ID, UniHdr.g, ImGearNativeDataTypes.UInt32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.ROWS_TAG_ID, UniHdr.h, ImGearNativeDataTypes.UInt32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.ILEVEL_TAG_ID, UniHdr.nu, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.FORMAT_TAG_ID, UniHdr.b, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.NUMBITS_TAG_ID, UniHdr.c, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.NCOLORS_TAG_ID, UniHdr.d, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.COLS_TAG_ID, UniHdr.g, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.ROWS_TAG_ID, UniHdr.h, ImGearNativeDataTypes.UINT32, true));
 			}
 			color = ColorTableFactory.n(UniHdr.c);
 			UniHdr.a(new ImGearRGBQuad[color]);
@@ -123,29 +123,29 @@ namespace ImageFormats
 					}
 					break;
 				default:
-					ImGearException.ThrowError(ImGearErrorCodes.InvalidMetadata, "The image has incorrect NumberOfPlanes.");
+					ImGearException.ThrowError(ImGearErrorCodes.WRONG_METADATA_FORMAT, "The image has incorrect NumberOfPlanes.");
 					break;
 			}
 			return UniHdr;
 		}
 
-		public override __n5feceb66ffc86f38d952786c GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			return null;
 		}
 
-		public override int GetPageCount(ImageStream Stream, __n5feceb66ffc86f38d952786c FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 		{
 			return 1;
 		}
 
-		public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, __n5feceb66ffc86f38d952786c frmtOptions)
+		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
-			using (SavingParams par=base.a(page, frmtOptions, compression, saveOptions))
+			using (ConversionResult par=base.a(page, frmtOptions, compression, saveOptions))
 			{
 				if (par == null)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.InconsistentImageAndCompression, "The image is incompatible with the output format and/or compression.", 
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 
 												(int)ErrorParameterIDs.CompressionId, (int)compression);
 				}
 			}
@@ -160,7 +160,7 @@ namespace ImageFormats
 			return ((A * B + 31) & ~31) >> 3;
 		}
 
-		private void DecodeBilevel ( ImGearRasterPage Page, ImageStream Stream, PaletteHeader Header )
+		private void DecodeBilevel ( ImGearRasterPage Page, EndianStream Stream, PaletteHeader Header )
 		{
 			BilevelDib Dib = (BilevelDib)Page.DIB;
 			// Figure out the row length of input data.
@@ -179,7 +179,7 @@ namespace ImageFormats
 			}
 		}
 
-		private void DecodeFourBit ( ImGearRasterPage Page, ImageStream Stream, PaletteHeader Header )
+		private void DecodeFourBit ( ImGearRasterPage Page, EndianStream Stream, PaletteHeader Header )
 		{
 			// Figure out the row length of input data.
 			int InputRowLen = (Header.g + 7) >> 3;
@@ -200,7 +200,7 @@ namespace ImageFormats
 			}
 		}
 
-		private void DecodeEightBit ( ImGearRasterPage Page, ImageStream Stream, PaletteHeader Header )
+		private void DecodeEightBit ( ImGearRasterPage Page, EndianStream Stream, PaletteHeader Header )
 		{
 			// Figure out the row length of input data.
 			int InputRowLen = (Header.g + 7) >> 3;
@@ -222,20 +222,20 @@ namespace ImageFormats
 			}
 		}
 
-		public override void DecodePixels(ImGearRasterPage igPage, ImageStream stream, __n4e07408562bedb8b60ce05c1 UniHdr)
+		public override void DecodePixels(ImGearRasterPage igPage, EndianStream stream, FormatInfoBase UniHdr)
 		{
 			PaletteHeader Header = (PaletteHeader)UniHdr;
 			Header.nv ( igPage, stream, Header );
 		}
 
-		private partial class PaletteHeader : __n4e07408562bedb8b60ce05c1
+		private partial class PaletteHeader : FormatInfoBase
 		{
 			public PaletteHeader()
 				: base()
 			{
 			}
 
-			public void ReadHeaderFields (ImageStream Stream )	
+			public void ReadHeaderFields (EndianStream Stream )	
 			{
 				nu = Stream.a();	// ilevel
 				this.b = Stream.a();	//format
@@ -259,12 +259,12 @@ namespace ImageFormats
 			{
 				get
 				{
-					return  ImGearCompressions.None;
+					return  ImGearCompressions.NONE;
 				}
 			}
 		} //end of class
 
-		private class PaletteOptions : __n5feceb66ffc86f38d952786c
+		private class PaletteOptions : Codecs.FormatOptions
 		{
 			public PaletteOptions()
 				: base()

@@ -2,8 +2,8 @@ namespace ImageFormats
 {
     using System;
     using System.Collections;
-    using b;
-    using c;
+    using App.Metadata;
+    using Codecs;
     using ImageGear.Core;
     using ImageGear.Formats;
     using ImageGear.Processing;
@@ -11,7 +11,7 @@ namespace ImageFormats
 
     internal partial class PsdCodec : RasterFormatBase
     {
-        public override SavingParams PrepareSavingParams(ImGearRasterPage page, global::c.__n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+        public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
             PsdDecodeOptions options = (PsdDecodeOptions)frmtOptions;
             switch (compression)
@@ -29,12 +29,12 @@ namespace ImageFormats
                     return null;
             }
             ArrayList formats = new ArrayList();
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.Indexed, 1, 0, null));
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.Indexed, 8, 0, null));
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.I, 8, 0, null));
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Extra, 8, 0, null));
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Alpha, 8, 0, null));
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Alpha | ImGearColorSpaceIDs.Extra, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.I, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Extra, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Alpha, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Alpha | ImGearColorSpaceIDs.Extra, 8, 0, null));
             bool allowRgb = true;
             if (page.DIB != null)
             {
@@ -49,14 +49,14 @@ namespace ImageFormats
             }
             if (allowRgb)
             {
-                formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB, 8, 0, null));
+                formats.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, null));
             }
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB | ImGearColorSpaceIDs.Extra, 8, 0, null));
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB | ImGearColorSpaceIDs.Alpha, 8, 0, null));
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB | ImGearColorSpaceIDs.Alpha | ImGearColorSpaceIDs.Extra, 8, 0, null));
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.CMYK, 8, 0, null));
-            formats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.CMYK | ImGearColorSpaceIDs.Extra, 8, 0, null));
-            SavingParams.CreationOptions creation = default(SavingParams.CreationOptions);
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.RGB | ImGearColorSpaceIDs.Extra, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.RGB | ImGearColorSpaceIDs.Alpha, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.RGB | ImGearColorSpaceIDs.Alpha | ImGearColorSpaceIDs.Extra, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.CMYK, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.CMYK | ImGearColorSpaceIDs.Extra, 8, 0, null));
+            ConversionResult.CreationOptions creation = default(ConversionResult.CreationOptions);
             creation.CompleteConstruction = allocateBuffers;
             creation.ConversionMode = saveOptions != null ? saveOptions.ConversionMode : default(ImGearRasterConversionModes);
             creation.SupportedPixelFormats = formats;
@@ -66,11 +66,11 @@ namespace ImageFormats
 
         public PsdCodec()
         {
-            this.p();
+            this.RegisterFormat();
             this.r();
         }
 
-        public override bool CanBeDetected(ImageStream stream)
+        public override bool CanBeDetected(EndianStream stream)
         {
             bool detected = false;
             if (stream.CheckLength(6L))
@@ -84,10 +84,10 @@ namespace ImageFormats
             return detected;
         }
 
-        public override ImGearRasterPage CreatePage(global::c.__n4e07408562bedb8b60ce05c1 header)
+        public override ImGearRasterPage CreatePage(FormatInfoBase header)
         {
             PsdImageHeader psdHeader = (PsdImageHeader)header;
-            global::c.__n4e07408562bedb8b60ce05c1 headerBase = psdHeader;
+            FormatInfoBase headerBase = psdHeader;
             int[] depths = null;
             ImGearLayeredPage page = null;
             ChannelLayout layout = GetChannelLayout(psdHeader, -1);
@@ -120,7 +120,7 @@ namespace ImageFormats
                             }
                             catch (Exception ex)
                             {
-                                ImGearWarning.a(ImGearErrorCodes.COLOR_PROFILE, ex.Message);
+                                ImGearWarning.a(ImGearErrorCodes.CANT_READ_PROFILE, ex.Message);
                             }
                         }
                     }
@@ -176,25 +176,25 @@ namespace ImageFormats
             return page;
         }
 
-        public override int GetPageCount(ImageStream Stream, global::c.__n5feceb66ffc86f38d952786c FrmtOptions)
+        public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
         {
             return 1;
         }
 
-        public override ThumbnailHeader DecodeThumbnailHeader(ImageStream stream, int pageNum, bool readMetaData, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+        public override BasicFormatInfo DecodeThumbnailHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
             PsdImageHeader header = (PsdImageHeader)DecodeHeader(stream, pageNum, true, frmtOptions);
             PsdDecodeOptions options = (PsdDecodeOptions)frmtOptions;
             options.a = header;
             if (options.a != null && options.a.jt.dwSize > 0u)
             {
-                ThumbnailHeader thumbnail = new PsdThumbnailHeader(options.a.jt);
+                BasicFormatInfo thumbnail = new PsdThumbnailHeader(options.a.jt);
                 return thumbnail;
             }
             return null;
         }
 
-        public override void DecodeThumbnailPixels(ImGearRasterPage page, ImageStream stream, ThumbnailHeader header)
+        public override void DecodeThumbnailPixels(ImGearRasterPage page, EndianStream stream, BasicFormatInfo header)
         {
             PsdThumbnailHeader thumbnail = (PsdThumbnailHeader)header;
             if (thumbnail != null)
@@ -203,19 +203,19 @@ namespace ImageFormats
             }
         }
 
-        public override ImGearRasterPage CreateThumbnailPage(ThumbnailHeader header)
+        public override ImGearRasterPage CreateThumbnailPage(BasicFormatInfo header)
         {
             PsdThumbnailHeader thumbnail = (PsdThumbnailHeader)header;
             return thumbnail.CreateRasterPage();
         }
 
-        public override global::c.__n4e07408562bedb8b60ce05c1 DecodeHeader(ImageStream igStream, int PageNumIn, bool ReadMetaData, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+        public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNumIn, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
         {
             PsdDecodeOptions options = (PsdDecodeOptions)frmtOptions;
             int index;
             int channel;
             PsdImageHeader header = new PsdImageHeader();
-            global::c.__n4e07408562bedb8b60ce05c1 headerBase = header;
+            FormatInfoBase headerBase = header;
             int startPosition;
             uint colorDataLength;
             __ne7f6c011776e8db7cd330b54.PSD_RESOLUTION resolution = default(__ne7f6c011776e8db7cd330b54.PSD_RESOLUTION);
@@ -247,14 +247,14 @@ namespace ImageFormats
             header.ju.YDenominator = 1;
             header.ju.Units = ImGearResolutionUnits.INCHES;
             header.c = -1;
-            igStream.a(IGByteOrder.BigEndian);
+            igStream.a(IGByteOrder.BIG_ENDIAN);
             startPosition = (int)igStream.Position;
             header.a.ReadFrom(igStream);
             if (ReadMetaData)
             {
-                headerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2100, header.a.aSignature, ImGearNativeDataTypes.BYTE_ARRAY, false));
+                headerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2100, header.a.aSignature, ImGearNativeDataTypes.RAW_DATA, false));
                 headerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2101, header.a.wVersion, ImGearNativeDataTypes.UINT16, false));
-                headerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2151, header.a.aReserved, ImGearNativeDataTypes.BYTE_ARRAY, false));
+                headerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2151, header.a.aReserved, ImGearNativeDataTypes.RAW_DATA, false));
                 headerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2152, header.a.wChannels, ImGearNativeDataTypes.UINT16, false));
                 headerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2102, header.a.dwRows, ImGearNativeDataTypes.UINT32, false));
                 headerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2103, header.a.dwColumns, ImGearNativeDataTypes.UINT32, false));
@@ -263,7 +263,7 @@ namespace ImageFormats
             }
             if (igStream.Position - startPosition != 26L)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_HEADER, "Can't read header.", (int)(igStream.Position - startPosition));
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Can't read header.", (int)(igStream.Position - startPosition));
             }
             switch (header.a.wMode)
             {
@@ -326,7 +326,7 @@ namespace ImageFormats
             {
                 headerBase.a().Children.Add(resourcesTree);
             }
-            igStream.Seek(resourcesStart, IGSeekOrigin.Begin);
+            igStream.Seek(resourcesStart, IGSeekOrigin.BEGIN);
             while (igStream.Position < resourcesStart + (long)resourcesLength)
             {
                 startPosition = (int)igStream.Position;
@@ -387,7 +387,7 @@ namespace ImageFormats
                             }
                             catch (Exception ex)
                             {
-                                ImGearWarning.a(ImGearErrorCodes.COLOR_PROFILE, ex.Message);
+                                ImGearWarning.a(ImGearErrorCodes.CANT_READ_PROFILE, ex.Message);
                             }
                         }
                         break;
@@ -398,7 +398,7 @@ namespace ImageFormats
                 int resourceSize = 10 + (int)resource.dwNameLen + (int)resource.dwDataLen;
                 igStream.Position = startPosition + resourceSize;
             }
-            igStream.Seek(resourcesStart + resourcesLength, IGSeekOrigin.Begin);
+            igStream.Seek(resourcesStart + resourcesLength, IGSeekOrigin.BEGIN);
             ushort layerCount = 0;
             long layerInfoLength = ReadLength(igStream, header.a);
             header.d = (int)(igStream.Position + layerInfoLength);
@@ -481,7 +481,7 @@ namespace ImageFormats
                     }
                     if (!compositeOnly && layerIndex >= layerCount)
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_PARAMETER, "Layer with the specified index does not exists.", layerIndex, (int)layerCount);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Layer with the specified index does not exists.", layerIndex, (int)layerCount);
                     }
                     else
                     {
@@ -539,7 +539,7 @@ namespace ImageFormats
                             {
                                 header.c = 0;
                                 header.jx = null;
-                                ImGearException.ThrowError(ImGearErrorCodes.INVALID_PARAMETER, "Layer with the specified index does not contain DIB data.", layerIndex, 0);
+                                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Layer with the specified index does not contain DIB data.", layerIndex, 0);
                             }
                         }
                         for (index = 0; index < header.jv; index++)
@@ -549,7 +549,7 @@ namespace ImageFormats
                                 header.jw[index].jg[channel].b = (ushort)igStream.a();
                                 header.jw[index].jg[channel].iy = (int)igStream.Position;
                                 long skip = (long)header.jw[index].jg[channel].ix - 2L;
-                                igStream.Seek((int)skip, IGSeekOrigin.Current);
+                                igStream.Seek((int)skip, IGSeekOrigin.CURRENT);
                             }
                         }
                         if (layer16Block != null && (layersLength & 1L) != 0L)
@@ -558,7 +558,7 @@ namespace ImageFormats
                         }
                         if (header.jx != null && header.jx.jg[0].b > 3)
                         {
-                            ImGearException.ThrowError(ImGearErrorCodes.COMPRESSION_NOT_SUPPORTED, "Image compression is not supported.", (int)header.jx.jg[0].b, 0);
+                            ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "Image compression is not supported.", (int)header.jx.jg[0].b, 0);
                             return null;
                         }
                         if (header.jx != null)
@@ -591,7 +591,7 @@ namespace ImageFormats
                 header.jv = 0;
                 header.b = 0;
             }
-            igStream.Seek(header.d, IGSeekOrigin.Begin);
+            igStream.Seek(header.d, IGSeekOrigin.BEGIN);
             if (header.jx == null)
             {
                 header.jy = (ushort)igStream.a();
@@ -631,7 +631,7 @@ namespace ImageFormats
             return header;
         }
 
-        public override void DecodePixels(ImGearRasterPage Page, ImageStream igStream, global::c.__n4e07408562bedb8b60ce05c1 Header)
+        public override void DecodePixels(ImGearRasterPage Page, EndianStream igStream, FormatInfoBase Header)
         {
             PsdImageHeader header = (PsdImageHeader)Header;
             ReadImageData(igStream, header, Page);
@@ -871,7 +871,7 @@ namespace ImageFormats
             return options;
         }
 
-        private void WriteLayerAndMaskInfo(ImGearRasterPage page, ImageStream stream, PsdDecodeOptions options, global::c.__n5feceb66ffc86f38d952786c formatOptions, ImGearSaveOptions saveOptions, ImGearCompressions compression, PsdImageHeader header)
+        private void WriteLayerAndMaskInfo(ImGearRasterPage page, EndianStream stream, PsdDecodeOptions options, Codecs.FormatOptions formatOptions, ImGearSaveOptions saveOptions, ImGearCompressions compression, PsdImageHeader header)
         {
             long sectionStart = stream.Position;
             long sectionLength = 0L;
@@ -1089,7 +1089,7 @@ namespace ImageFormats
                         if (layer != null && layer is ImGearImageLayer)
                         {
                             ImGearImageLayer imageLayer = (ImGearImageLayer)layeredPage.Layers[layerIndex];
-                            SavingParams layerParams = base.a((ImGearRasterPage)imageLayer.Image, formatOptions, compression, saveOptions);
+                            ConversionResult layerParams = base.a((ImGearRasterPage)imageLayer.Image, formatOptions, compression, saveOptions);
                             options.kh = PSD_Compressions.DEFLATE_PRED;
                             long[] channelLengths = a((ImGearRasterPage)imageLayer.Image, stream, options, layerParams);
                             endPosition = stream.Position;
@@ -1177,9 +1177,9 @@ namespace ImageFormats
                     byte[] xmpData = __nd4735e3a265e16eee03f5971.c(xmpCopy);
                     if (xmpData != null)
                     {
-                        ImGearMetadataTree xmpTree = new ImGearMetadataTree(ImGearMetadataFormats.PHOTOSHOP, 1060, (string)null);
-                        xmpTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP, 2, xmpData.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
-                        xmpTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP, 4, xmpData, ImGearNativeDataTypes.BYTE_ARRAY, false));
+                        ImGearMetadataTree xmpTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 1060, (string)null);
+                        xmpTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2, xmpData.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
+                        xmpTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 4, xmpData, ImGearNativeDataTypes.RAW_DATA, false));
                         resources.Children.Add(xmpTree);
                     }
                 }
@@ -1193,7 +1193,7 @@ namespace ImageFormats
                     resources.Children.Remove(profileTree);
                     profileTree.b(source);
                 }
-                profileTree = new ImGearMetadataTree(ImGearMetadataFormats.PHOTOSHOP, 1039, "ICC Profile");
+                profileTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 1039, "ICC Profile");
                 resources.Children.Add(profileTree);
             }
             if (page.DIB.ExtraChannelInfo != null)
@@ -1204,10 +1204,10 @@ namespace ImageFormats
                     resources.Children.Remove(displayTree);
                     displayTree.b(source);
                 }
-                displayTree = new ImGearMetadataTree(ImGearMetadataFormats.PHOTOSHOP, 1007, "DisplayInfo");
+                displayTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 1007, "DisplayInfo");
                 byte[] displayData = u.c.CreatePhotoshopExtraChannelsInfo(page.DIB.ExtraChannelInfo, page.DIB.ColorSpace.ContainsAlpha);
-                displayTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP, 2, displayData.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
-                displayTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP, 4, displayData, ImGearNativeDataTypes.BYTE_ARRAY, false));
+                displayTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2, displayData.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
+                displayTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 4, displayData, ImGearNativeDataTypes.RAW_DATA, false));
                 resources.Children.Add(displayTree);
             }
             if (page.DIB.ExtraChannelInfo != null)
@@ -1218,18 +1218,18 @@ namespace ImageFormats
                     resources.Children.Remove(namesTree);
                     namesTree.b(source);
                 }
-                namesTree = new ImGearMetadataTree(ImGearMetadataFormats.PHOTOSHOP, 1006, "AlphaNames");
+                namesTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 1006, "AlphaNames");
                 string[] names = u.c.CreatePhotoshopExtraChannelsNamesFromDib(page.DIB.ExtraChannelInfo, page.DIB.ColorSpace.IsPremultiplied);
                 byte[] namesData = u.c.CreatePhotoshopExtraChannelsNamesTag(names);
-                namesTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP, 2, namesData.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
-                namesTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP, 4, namesData, ImGearNativeDataTypes.BYTE_ARRAY, false));
+                namesTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2, namesData.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
+                namesTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 4, namesData, ImGearNativeDataTypes.RAW_DATA, false));
                 resources.Children.Add(namesTree);
             }
             result = __ne7f6c011776e8db7cd330b54.b(resources);
             return result;
         }
 
-        private static void WritePackBits(ImageStream stream, byte[] data)
+        private static void WritePackBits(EndianStream stream, byte[] data)
         {
             int literalLength;
             int count;
@@ -1280,7 +1280,7 @@ namespace ImageFormats
             }
         }
 
-        private static void WriteChannel(ImageStream stream, PSD_FILE_HDR fileHeader, ImGearRasterPage page, SavingParams savingParams, int channel, bool flag)
+        private static void WriteChannel(EndianStream stream, PSD_FILE_HDR fileHeader, ImGearRasterPage page, ConversionResult savingParams, int channel, bool flag)
         {
             PsdChannelWriter writer = new PsdChannelWriter(page.DIB, fileHeader, savingParams, flag);
             writer.WriteChannelData(stream, channel);
@@ -1306,12 +1306,12 @@ namespace ImageFormats
             }
         }
 
-        public override void WritePage(ImGearRasterPage Page, ImageStream igStream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, global::c.__n5feceb66ffc86f38d952786c frmtOptions)
+        public override void WritePage(ImGearRasterPage Page, EndianStream igStream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
         {
             this.SavePage(Page, igStream, PageNum, Compression, SaveMode, saveOptions, frmtOptions, 1);
         }
 
-        internal void SavePage(ImGearRasterPage page, ImageStream stream, int pageNumber, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, global::c.__n5feceb66ffc86f38d952786c formatOptions, int option)
+        internal void SavePage(ImGearRasterPage page, EndianStream stream, int pageNumber, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions formatOptions, int option)
         {
             ImGearRasterPage target = page;
             if (!(target is ImGearLayeredPage))
@@ -1337,16 +1337,16 @@ namespace ImageFormats
                 }
             }
             PsdDecodeOptions options = (PsdDecodeOptions)formatOptions;
-            if (compression == ImGearCompressions.UNKNOWN)
+            if (compression == ImGearCompressions.AUTO)
             {
                 compression = ImGearCompressions.NONE;
             }
-            SavingParams savingParams = base.a(target, formatOptions, compression, saveOptions);
+            ConversionResult savingParams = base.a(target, formatOptions, compression, saveOptions);
             try
             {
                 if (savingParams == null)
                 {
-                    ImGearException.ThrowError(ImGearErrorCodes.INCOMPATIBLE_FORMAT, "The image is incompatible with the output format and/or compression.", 16, (int)compression);
+                    ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", 16, (int)compression);
                 }
                 this.a(target, stream, pageNumber, options, formatOptions, saveOptions, savingParams, compression, option);
                 pe(target, stream, options, savingParams);
@@ -1388,7 +1388,7 @@ namespace ImageFormats
             return matches;
         }
 
-        private static bool ReadResource(ImageStream stream, ref PSD_RESOURCE resource)
+        private static bool ReadResource(EndianStream stream, ref PSD_RESOURCE resource)
         {
             byte nameLength;
             bool result = false;
@@ -1417,7 +1417,7 @@ namespace ImageFormats
             }
             if (stream.Position - start != 11 + nameLength)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_HEADER, "Can't read header.", (int)(stream.Position - start));
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Can't read header.", (int)(stream.Position - start));
             }
             else
             {
@@ -1426,7 +1426,7 @@ namespace ImageFormats
             return result;
         }
 
-        private static void ReadLayerRecord(ImageStream stream, PsdImageHeader header, LayerRecord layer)
+        private static void ReadLayerRecord(EndianStream stream, PsdImageHeader header, LayerRecord layer)
         {
             layer.a = (uint)stream.b9();
             layer.b = (uint)stream.b9();
@@ -1484,7 +1484,7 @@ namespace ImageFormats
                     count = (int)((layer.jo.dwLength - 8u) / 8u);
                     if (!stream.CheckLength(stream.Position + (long)count * 8L))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_HEADER, "Can't read header.", (int)stream.Position);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Can't read header.", (int)stream.Position);
                     }
                     layer.jo.lpRanges = new DataRange[count];
                     for (index = 0; index < count; index++)
@@ -1502,7 +1502,7 @@ namespace ImageFormats
             }
             int used = (nameLength + 1) % 4;
             count = (4 - used) % 4;
-            stream.Seek(count, IGSeekOrigin.Current);
+            stream.Seek(count, IGSeekOrigin.CURRENT);
             count = extraStart + (int)layer.e - (int)stream.Position;
             if (count >= 12)
             {
@@ -1537,11 +1537,11 @@ namespace ImageFormats
             count = extraStart + (int)layer.e - (int)stream.Position;
             if (count != 0)
             {
-                stream.Seek(count, IGSeekOrigin.Current);
+                stream.Seek(count, IGSeekOrigin.CURRENT);
             }
         }
 
-        private static void ReadChannelLine(ImageStream stream, ref CH_CHANNEL channel, int lineBytes, int bytesPerSample)
+        private static void ReadChannelLine(EndianStream stream, ref CH_CHANNEL channel, int lineBytes, int bytesPerSample)
         {
             int decoded = 0;
             int i;
@@ -1560,7 +1560,7 @@ namespace ImageFormats
             if (channel.wCompression < 2 && available < needed && channel.lSize != 0)
             {
                 Array.Copy(channel.lpBuffer, channel.lCurBuffPos, channel.lpBuffer, 0, available);
-                stream.Seek(channel.lFilePos, IGSeekOrigin.Begin);
+                stream.Seek(channel.lFilePos, IGSeekOrigin.BEGIN);
                 needed = channel.lBuffSize - available;
                 if (needed > channel.lSize)
                 {
@@ -1569,7 +1569,7 @@ namespace ImageFormats
                 if (!stream.CheckLength(stream.Position + needed))
                 {
                     ByteArrayUtil.a(channel.lpBuffer, available, needed, (byte)0);
-                    ImGearWarning.a(ImGearErrorCodes.READ_FAILED, "PSD file pixel data read failed.");
+                    ImGearWarning.a(ImGearErrorCodes.CANT_READ_PIXELS, "PSD file pixel data read failed.");
                 }
                 else
                 {
@@ -1635,7 +1635,7 @@ namespace ImageFormats
                 }
                 stream.Position = channel.lFilePos;
                 IGByteOrder savedOrder = stream.a();
-                stream.a(IGByteOrder.LittleEndian);
+                stream.a(IGByteOrder.LITTLE_ENDIAN);
                 InflateInto(stream, ref channel.stateDeflate, ref channel.lpImageBuff, lineBytes);
                 stream.a(savedOrder);
                 channel.lSize = channel.lSize - (int)(stream.Position - channel.lFilePos);
@@ -1670,7 +1670,7 @@ namespace ImageFormats
             }
         }
 
-        internal static int InflateInto(ImageStream stream, ref t.g state, ref byte[] buffer, int length)
+        internal static int InflateInto(EndianStream stream, ref t.g state, ref byte[] buffer, int length)
         {
             long available = 0L;
             int offset;
@@ -1721,7 +1721,7 @@ namespace ImageFormats
             return length;
         }
 
-        private static int ReadZlibHeader(ImageStream stream, ref t.g state)
+        private static int ReadZlibHeader(EndianStream stream, ref t.g state)
         {
             byte method = 0;
             byte flags = 0;
@@ -1787,7 +1787,7 @@ namespace ImageFormats
             return table[(int)(scaled + 0.5)];
         }
 
-        private static void ReadImageData(ImageStream stream, PsdImageHeader header, ImGearRasterPage page)
+        private static void ReadImageData(EndianStream stream, PsdImageHeader header, ImGearRasterPage page)
         {
             ReadChannels(stream, header, page.DIB, -1);
             if (page is ImGearLayeredPage)
@@ -1886,7 +1886,7 @@ namespace ImageFormats
             }
         }
 
-        private static void ReadChannels(ImageStream stream, PsdImageHeader header, ImGearDIB dib, int layerIndex)
+        private static void ReadChannels(EndianStream stream, PsdImageHeader header, ImGearDIB dib, int layerIndex)
         {
             int lineBytes;
             int width;
@@ -2104,7 +2104,7 @@ namespace ImageFormats
                                 short[] content = (short[])raster.Content;
                                 for (x = 0; x < width; x++)
                                 {
-                                    content[raster.Offset + x] = UInt32Writer.a(channels[0].lpImageBuff, x * bytesPerSample, IGByteOrder.BigEndian);
+                                    content[raster.Offset + x] = UInt32Writer.a(channels[0].lpImageBuff, x * bytesPerSample, IGByteOrder.BIG_ENDIAN);
                                 }
                             }
                             break;
@@ -2418,7 +2418,7 @@ namespace ImageFormats
             return 2;
         }
 
-        private static long ReadLength(ImageStream stream, PSD_FILE_HDR fileHeader)
+        private static long ReadLength(EndianStream stream, PSD_FILE_HDR fileHeader)
         {
             long length = 0L;
             if (fileHeader.wVersion == 2)
@@ -2432,7 +2432,7 @@ namespace ImageFormats
             return length;
         }
 
-        private static int ReadRleCount(ImageStream stream, PSD_FILE_HDR fileHeader)
+        private static int ReadRleCount(EndianStream stream, PSD_FILE_HDR fileHeader)
         {
             int count = 0;
             if (fileHeader.wVersion == 2)
@@ -2446,7 +2446,7 @@ namespace ImageFormats
             return count;
         }
 
-        private static void WriteLength(ImageStream stream, PSD_FILE_HDR fileHeader, ulong length)
+        private static void WriteLength(EndianStream stream, PSD_FILE_HDR fileHeader, ulong length)
         {
             if (fileHeader.wVersion == 2)
             {
@@ -2457,7 +2457,7 @@ namespace ImageFormats
             stream.be((int)shortLength);
         }
 
-        private static void WriteRleCount(ImageStream stream, PSD_FILE_HDR fileHeader, uint count)
+        private static void WriteRleCount(EndianStream stream, PSD_FILE_HDR fileHeader, uint count)
         {
             if (fileHeader.wVersion == 2)
             {
@@ -2518,13 +2518,13 @@ namespace ImageFormats
                 jd = null;
             }
 
-            public void ReadWithOffset(ImageStream stream, PSD_FILE_HDR fileHeader)
+            public void ReadWithOffset(EndianStream stream, PSD_FILE_HDR fileHeader)
             {
                 this.ReadHeaderFields(stream, fileHeader);
                 this.ReadBody(stream, jc);
             }
 
-            protected void ReadHeaderFields(ImageStream stream, PSD_FILE_HDR fileHeader)
+            protected void ReadHeaderFields(EndianStream stream, PSD_FILE_HDR fileHeader)
             {
                 ja = stream.c(4);
                 jb = stream.c(4);
@@ -2549,17 +2549,17 @@ namespace ImageFormats
                 }
                 if (!PsdCodec.MatchesPrefix(__ne7f6c011776e8db7cd330b54.b.b, ja) && !PsdCodec.MatchesPrefix(__ne7f6c011776e8db7cd330b54.b.c, ja))
                 {
-                    ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_HEADER, "Can't read header.", (int)(stream.Position - 8L));
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Can't read header.", (int)(stream.Position - 8L));
                 }
             }
 
-            protected void ReadBody(ImageStream stream, uint length)
+            protected void ReadBody(EndianStream stream, uint length)
             {
                 if (length != 0u)
                 {
                     if (!stream.CheckLength(stream.Position + (long)length))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_HEADER, "Can't read header.", (int)stream.Position);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Can't read header.", (int)stream.Position);
                     }
                     jd = stream.c((int)length);
                 }
@@ -2584,13 +2584,13 @@ namespace ImageFormats
 
         private partial class ExtendedResourceBlock : ResourceBlock
         {
-            public new void ReadWithOffset(ImageStream stream, PSD_FILE_HDR fileHeader)
+            public new void ReadWithOffset(EndianStream stream, PSD_FILE_HDR fileHeader)
             {
                 this.ReadHeaderFields(stream, fileHeader);
                 je = stream.Position;
             }
 
-            public int ReadStoredLength(ImageStream stream)
+            public int ReadStoredLength(EndianStream stream)
             {
                 long position = stream.Position;
                 stream.Position = je;
@@ -2619,7 +2619,7 @@ namespace ImageFormats
 
         internal partial struct PSD_FILE_HDR
         {
-            public void ReadFrom(ImageStream stream)
+            public void ReadFrom(EndianStream stream)
             {
                 aSignature = stream.c(4);
                 wVersion = (ushort)stream.a();
@@ -2632,7 +2632,7 @@ namespace ImageFormats
             }
         }
 
-        private partial class PsdImageHeader : global::c.__n4e07408562bedb8b60ce05c1
+        private partial class PsdImageHeader : FormatInfoBase
         {
             public PsdImageHeader()
             {
@@ -2645,7 +2645,7 @@ namespace ImageFormats
             {
                 get
                 {
-                    ImGearCompressions compression = ImGearCompressions.UNKNOWN;
+                    ImGearCompressions compression = ImGearCompressions.AUTO;
                     switch (jy)
                     {
                         case 0:
@@ -2664,21 +2664,21 @@ namespace ImageFormats
             }
         }
 
-        private partial class PsdDecodeOptions : global::c.__n5feceb66ffc86f38d952786c
+        private partial class PsdDecodeOptions : Codecs.FormatOptions
         {
             public PsdDecodeOptions()
             {
             }
         }
 
-        internal partial class PsdThumbnailHeader : ThumbnailHeader
+        internal partial class PsdThumbnailHeader : BasicFormatInfo
         {
             public PsdThumbnailHeader(__ne7f6c011776e8db7cd330b54.PSD_THUMBNAIL InPSDThumbnailHeader)
             {
                 kk = InPSDThumbnailHeader;
             }
 
-            public void ReadFromStream(ImageStream stream)
+            public void ReadFromStream(EndianStream stream)
             {
             }
 
@@ -2689,14 +2689,14 @@ namespace ImageFormats
                 return page;
             }
 
-            public void LoadThumbnailPixels(ImGearRasterPage page, ImageStream stream)
+            public void LoadThumbnailPixels(ImGearRasterPage page, EndianStream stream)
             {
                 ImGearLoadOptions loadOptions = new ImGearLoadOptions();
                 loadOptions.Format = ImGearFormats.JPG;
                 loadOptions.ThumbnailLoading = false;
                 IGDetectData detectData = new IGDetectData();
                 global::c.__n6b86b273ff34fce19d6b804e filter = (global::c.__n6b86b273ff34fce19d6b804e)ImGearFileFormats.Filters.Get(loadOptions.Format);
-                stream.Seek(kk.lOffset, IGSeekOrigin.Begin);
+                stream.Seek(kk.lOffset, IGSeekOrigin.BEGIN);
                 ImGearPage loaded = filter.ReadData(stream, 0, IGFormatCommands.READ, detectData, loadOptions);
                 ((ImGearPage)page).a(loaded.DIB);
                 loaded.a((ImGearDIB)null);
@@ -2706,7 +2706,7 @@ namespace ImageFormats
             {
                 get
                 {
-                    return ImGearCompressions.UNKNOWN;
+                    return ImGearCompressions.AUTO;
                 }
             }
         }
@@ -2724,9 +2724,9 @@ namespace ImageFormats
                 return 0;
             }
 
-            private void CompressChannel(ImageStream stream, int unused, ref int dataStart)
+            private void CompressChannel(EndianStream stream, int unused, ref int dataStart)
             {
-                ImageStream output = stream;
+                EndianStream output = stream;
                 int written = 0;
                 ushort zlibHeader = 0;
                 t.g deflate = new t.g();
@@ -2749,7 +2749,7 @@ namespace ImageFormats
                 deflate.pIntPngMemBuf = null;
             }
 
-            public int WriteChannelData(ImageStream stream, int channel)
+            public int WriteChannelData(EndianStream stream, int channel)
             {
                 int dataStart = 0;
                 ks = channel;
@@ -2760,7 +2760,7 @@ namespace ImageFormats
 
             private partial struct AT_PSD_WRITE_TRANSFER_DATA
             {
-                public bool Initialize(ImageStream stream, PsdChannelWriter writer, SavingParams parameters)
+                public bool Initialize(EndianStream stream, PsdChannelWriter writer, ConversionResult parameters)
                 {
                     ios_Img = stream;
                     Saver = writer;

@@ -153,10 +153,10 @@ namespace ImageFormats
             RegisterFormat();
         }
 
-        public override int GetPageCount(ImageStream stream, FormatOptions frmtOptions)
+        public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
         {
             int Pages = 0;
-            stream.ByteOrder = IGByteOrder.BigEndian;
+            stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
             try
             {
                 while (true)
@@ -171,11 +171,11 @@ namespace ImageFormats
                     {
                         case ModcaRasterFormat.MODCAMarkers.BEGIN_PRESENT_TEXT:
                             Pages++;
-                            stream.Seek((long)(Length - 8), IGSeekOrigin.Current);
+                            stream.Seek((long)(Length - 8), IGSeekOrigin.CURRENT);
                             break;
 
                         default:
-                            stream.Seek((long)(Length - 8), IGSeekOrigin.Current);
+                            stream.Seek((long)(Length - 8), IGSeekOrigin.CURRENT);
                             break;
                     }
                 }
@@ -185,10 +185,10 @@ namespace ImageFormats
             }
             return Pages;
         }
-        internal bool PeekPtocaSignature(ImageStream stream)
+        internal bool PeekPtocaSignature(EndianStream stream)
         {
             ushort PTD = (ushort)stream.ReadInt16();
-            stream.Seek(-2, IGSeekOrigin.Current);
+            stream.Seek(-2, IGSeekOrigin.CURRENT);
             return (PTD == 0x2BD3);
         }
         internal void DrawText(PtocaHeader header)
@@ -262,7 +262,7 @@ namespace ImageFormats
             String s = AsciiConverter.GetString((int)header.Ptoca.OutputSize, header.Ptoca.OutputString, 0);
             G.DrawString(s, Font, brush, (float)pt.X, (float)pt.Y, StringFormat.GenericTypographic);
         }
-        public override void DecodePixels(ImGearRasterPage page, ImageStream stream, PageHeader header)
+        public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
         {
             PtocaHeader hdr = (PtocaHeader)header;
             Bitmap BMP = new Bitmap(page.DIB.Width, page.DIB.Height, PixelFormat.Format24bppRgb);
@@ -271,8 +271,8 @@ namespace ImageFormats
             G.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias;
             G.PageUnit = GraphicsUnit.Pixel;
             Font = new Font("Courier New", 24, FontStyle.Regular, GraphicsUnit.Document);
-            stream.Seek(0, IGSeekOrigin.Begin);
-            stream.ByteOrder = IGByteOrder.BigEndian;
+            stream.Seek(0, IGSeekOrigin.BEGIN);
+            stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
             try
             {
                 do
@@ -285,7 +285,7 @@ namespace ImageFormats
                     switch (Type)
                     {
                         case ModcaRasterFormat.MODCAMarkers.BEGIN_PRESENT_TEXT:
-                            stream.Seek((long)(Length - 8), IGSeekOrigin.Current);
+                            stream.Seek((long)(Length - 8), IGSeekOrigin.CURRENT);
                             break;
 
                         case ModcaRasterFormat.MODCAMarkers.PRESENT_TEXT_DATA:
@@ -317,7 +317,7 @@ namespace ImageFormats
                             break;
 
                         default:
-                            stream.Seek((long)(Length - 8), IGSeekOrigin.Current);
+                            stream.Seek((long)(Length - 8), IGSeekOrigin.CURRENT);
                             break;
                     }
                 } while (stream.BaseIO.Position < stream.BaseIO.Length);
@@ -331,7 +331,7 @@ namespace ImageFormats
                 DIB.UpdateRowFrom(0, i, temp.DIB.GetRowCopy(0, i, temp.DIB.Width));
         }
 
-        internal void ReadDescriptor(ImageStream stream, PtocaHeader header)
+        internal void ReadDescriptor(EndianStream stream, PtocaHeader header)
         {
             header.Ptoca.PtocaDescr.XPBase = (byte)stream.ReadByte();
             header.Ptoca.PtocaDescr.YPBase = (byte)stream.ReadByte();
@@ -345,7 +345,7 @@ namespace ImageFormats
             header.Ptoca.PtocaDescr.YpExtent = (uint)(header.Ptoca.PtocaDescr.YpExtent * header.Ptoca.Factor);
             header.Ptoca.PtocaDescr.TextFlags = stream.ReadInt16();
         }
-        internal uint ParseControls(ImageStream stream, PtocaHeader header, int len)
+        internal uint ParseControls(EndianStream stream, PtocaHeader header, int len)
         {
             uint res = 0;
             bool bFirst = false;
@@ -355,13 +355,13 @@ namespace ImageFormats
                 {
                     if (!PeekPtocaSignature(stream))
                         break;
-                    stream.Seek(2, IGSeekOrigin.Current);
+                    stream.Seek(2, IGSeekOrigin.CURRENT);
                 }
                 long read = stream.Position;
                 Len = (byte)stream.ReadByte();
                 if (Len == 0)
                 {
-                    stream.Seek(read, IGSeekOrigin.Begin);
+                    stream.Seek(read, IGSeekOrigin.BEGIN);
                     break;
                 }
                 byte type1 = (byte)stream.ReadByte();
@@ -623,12 +623,12 @@ namespace ImageFormats
                     case 0xED:
                         break;
                 }
-                stream.Seek(read + Len, IGSeekOrigin.Begin);
+                stream.Seek(read + Len, IGSeekOrigin.BEGIN);
             }
             return res;
         }
 
-        internal void ReadFontGrid(ImageStream stream, PtocaHeader header, int len)
+        internal void ReadFontGrid(EndianStream stream, PtocaHeader header, int len)
         {
             int i = 0;
             while (i < len)
@@ -660,17 +660,17 @@ namespace ImageFormats
                         header.Ptoca.Grid[header.Ptoca.GridSize].wWidth = (ushort)(stream.ReadInt16());
                         header.Ptoca.Grid[header.Ptoca.GridSize].wWidth = (ushort)(header.Ptoca.Grid[header.Ptoca.GridSize].wWidth * header.Ptoca.Factor);
                         header.Ptoca.GridSize++;
-                        stream.Seek(Length - 14, IGSeekOrigin.Current);
+                        stream.Seek(Length - 14, IGSeekOrigin.CURRENT);
                         break;
 
                     default:
-                        stream.Seek(Length - 6, IGSeekOrigin.Current);
+                        stream.Seek(Length - 6, IGSeekOrigin.CURRENT);
                         break;
                 }
             }
         }
 
-        public override PageHeader DecodeHeader(ImageStream stream, int pageNum, bool readMetaData, FormatOptions frmtOptions)
+        public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
             PtocaOptions opts = (PtocaOptions)frmtOptions;
             PtocaHeader hdr = new PtocaHeader();
@@ -680,7 +680,7 @@ namespace ImageFormats
             hdr.Ptoca.Color = System.Drawing.Color.FromArgb(0, 0, 0);
             hdr.Ptoca.IsFontChanged = false;
             int pageNo = -1;
-            stream.ByteOrder = IGByteOrder.BigEndian;
+            stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
             bool fLoop = true;
             ModcaRasterFormat.MODCAMarkers Type;
             do
@@ -717,7 +717,7 @@ namespace ImageFormats
                         ReadFontGrid(stream, hdr, Length);
                         break;
                 }
-                stream.Seek(fp + Length - 8, IGSeekOrigin.Begin);
+                stream.Seek(fp + Length - 8, IGSeekOrigin.BEGIN);
             } while (fLoop);
             hdr.Ptoca.Width = (short)hdr.Ptoca.PtocaDescr.XpExtent;
             hdr.Ptoca.Height = (short)hdr.Ptoca.PtocaDescr.YpExtent;
@@ -741,15 +741,15 @@ namespace ImageFormats
             return hdr;
         }
 
-        public override SavingParams PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+        public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
             ArrayList args = new ArrayList();
-            args.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB, 1, 0, null));
-            SavingParams res = SavingParamsBuilder.PrepareSavingParams(page, args, saveOptions, allocateBuffers);
+            args.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 1, 0, null));
+            ConversionResult res = RasterConversion.PrepareForSave(page, args, saveOptions, allocateBuffers);
             return res;
         }
 
-        public override bool CanBeDetected(ImageStream stream)
+        public override bool CanBeDetected(EndianStream stream)
         {
             if (!stream.CheckLength(5))
                 return false;
@@ -758,7 +758,7 @@ namespace ImageFormats
                 || ((Signature[2] == 0xD3) && (Signature[3] == 0xA8) && (Signature[4] == 0xA8));
         }
 
-        public override ImGearRasterPage CreatePage(PageHeader header)
+        public override ImGearRasterPage CreatePage(FormatInfoBase header)
         {
             Bitmap TempBitmap = new Bitmap(10, 10, PixelFormat.Format24bppRgb);
             Graphics G = Graphics.FromImage(TempBitmap);
@@ -778,12 +778,12 @@ namespace ImageFormats
             return page;
         }
 
-        public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum,
-            ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions)
+        public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum,
+            ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
         {
         }
 
-        internal class PtocaOptions : FormatOptions
+        internal class PtocaOptions : Codecs.FormatOptions
         {
             internal float Factor;
 
@@ -792,7 +792,7 @@ namespace ImageFormats
             }
         }
 
-        public class PtocaHeader : PageHeader
+        public class PtocaHeader : FormatInfoBase
         {
             public PTOCAHeader Ptoca;
 

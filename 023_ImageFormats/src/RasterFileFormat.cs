@@ -12,9 +12,9 @@ namespace ImageFormats
 	#region -- Class defitions --
 
 
-	internal partial class RasterFileFormat : c.RasterFormatBase
+	internal partial class RasterFileFormat : RasterFormatBase
 	{
-		public partial class FormatHeader : c.FormatHeaderBase //BTR specific header
+		public partial class FormatHeader : FormatInfoBase //BTR specific header
 		{
 			/// <summary>
 			/// Storage format 2 reports two-dimensional G3 and every other value reports
@@ -27,17 +27,17 @@ namespace ImageFormats
 				{
 					if (this.fh.Storageformat == 2)
 					{
-						return ImGearCompressions.imGearCompressionCCITTG32D;
+						return ImGearCompressions.CCITT_G32D;
 					}
 					else
 					{
-						return ImGearCompressions.imGearCompressionCCITTG3;
+						return ImGearCompressions.CCITT_G3;
 					}
 				}
 			}
 		}
 		
-		public class FormatOptions : c.FormatOptionsBase
+		public class FormatOptions : Codecs.FormatOptions
 		{
 		}
 
@@ -53,11 +53,11 @@ namespace ImageFormats
 		/// <summary>
 		/// The format holds a single page, so the count is fixed at 1 whatever the stream contains.
 		/// </summary>
-		public override int GetPageCount(b.ImageStream stream, c.FormatOptionsBase frmtOptions)
+		public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
 		{
 			return 1;
 		}
-		public override void DecodePixels(ImGearRasterPage page, b.ImageStream stream, c.FormatHeaderBase header)
+		public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
 		{
 			FormatHeader h = (FormatHeader)header;
 
@@ -113,7 +113,7 @@ namespace ImageFormats
 		/// order and sizes. For example, 1+2+1+2+2+1+2+1+1+16+16+2+81 gives 128 bytes, after which
 		/// the pixel data starts.
 		/// </summary>
-		public override c.FormatHeaderBase DecodeHeader(b.ImageStream stream, int pageNum, bool readMetaData, c.FormatOptionsBase frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			
 			FormatHeader header = new FormatHeader();
@@ -160,31 +160,31 @@ namespace ImageFormats
 				// previous-page and next-page blocks are not added here.
 				header.MetadataTree = new ImGearMetadataTree(ImGearMetadataFormats.imGearMetadataUserDefined, (int) ImGearMetadataFormats.imGearMetadataUserDefined);
 			
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 900, btrHeader.Manufacturer, ImGearNativeDataTypes.imGearNativeByte, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 901, btrHeader.Version, ImGearNativeDataTypes.imGearNativeUnsignedInt, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 902, btrHeader.Type, ImGearNativeDataTypes.imGearNativeByte, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 903, btrHeader.Xres, ImGearNativeDataTypes.imGearNativeUnsignedInt, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 904, btrHeader.Yres, ImGearNativeDataTypes.imGearNativeUnsignedInt, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 905, btrHeader.Bitsperpixel, ImGearNativeDataTypes.imGearNativeByte, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 906, btrHeader.Width, ImGearNativeDataTypes.imGearNativeUnsignedInt, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 907, btrHeader.Storageformat, ImGearNativeDataTypes.imGearNativeByte, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 908, btrHeader.Transformat, ImGearNativeDataTypes.imGearNativeByte, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 911, btrHeader.Height, ImGearNativeDataTypes.imGearNativeUnsignedInt, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 900, btrHeader.Manufacturer, ImGearNativeDataTypes.UINT8, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 901, btrHeader.Version, ImGearNativeDataTypes.UINT32, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 902, btrHeader.Type, ImGearNativeDataTypes.UINT8, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 903, btrHeader.Xres, ImGearNativeDataTypes.UINT32, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 904, btrHeader.Yres, ImGearNativeDataTypes.UINT32, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 905, btrHeader.Bitsperpixel, ImGearNativeDataTypes.UINT8, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 906, btrHeader.Width, ImGearNativeDataTypes.UINT32, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 907, btrHeader.Storageformat, ImGearNativeDataTypes.UINT8, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 908, btrHeader.Transformat, ImGearNativeDataTypes.UINT8, false));
+				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 911, btrHeader.Height, ImGearNativeDataTypes.UINT32, false));
 
 
 			}
 			return header;
 		}
 
-		public override c.SavingParams PrepareSavingParams(ImGearRasterPage page, c.FormatOptionsBase frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			System.Collections.ArrayList savingModes = new System.Collections.ArrayList();
 			// Only one saving mode is offered, a single-channel 1-bit indexed page, so the builder
 			// must convert to bilevel or fail.
-			c.ColorSpaceDescriptor png = new c.ColorSpaceDescriptor(ImGearColorSpaceIDs.IP, 1, 0, null);
+			PixelFormat png = new PixelFormat(ImGearColorSpaceIDs.IP, 1, 0, null);
 			savingModes.Add(png);
 
-			c.SavingParams prepareParam = c.SavingParamsBuilder.Build(page, savingModes, saveOptions, allocateBuffers);
+			ConversionResult prepareParam = c.SavingParamsBuilder.Build(page, savingModes, saveOptions, allocateBuffers);
 			return prepareParam;
 		}
 
@@ -192,7 +192,7 @@ namespace ImageFormats
 		/// Detection needs the first two bytes: 187 and then 1. Fewer than two bytes means the
 		/// stream is not this format.
 		/// </summary>
-		public override bool CanBeDetected(b.ImageStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			if (!stream.CheckLength(2L))
 			{
@@ -212,13 +212,13 @@ namespace ImageFormats
 			return false;
 		}
 
-		public override c.FormatOptionsBase GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			FormatOptions options = new FormatOptions();
 			return options;
 		}
 
-		public override ImGearRasterPage CreatePage(c.FormatHeaderBase header)
+		public override ImGearRasterPage CreatePage(FormatInfoBase header)
 		{
 			FormatHeader hew = (FormatHeader)header;
 			int[] ChCounts = { 1 };
@@ -237,16 +237,16 @@ namespace ImageFormats
 			return newPage;
 		}
 		
-		public override void WritePage(ImGearRasterPage page, b.ImageStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, c.FormatOptionsBase frmtOptions)
+		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
 			FormatOptions options = (FormatOptions) frmtOptions;
-			using (c.SavingParams prepareParam = base.GetSavingParams(page, frmtOptions, compression, saveOptions))
+			using (ConversionResult prepareParam = base.GetSavingParams(page, frmtOptions, compression, saveOptions))
 			{
 				if (prepareParam == null)
 				{
 					// A null saving params means the page could not be mapped to the single
 					// bilevel mode that PrepareSavingParams offers.
-					ImGearException.ThrowError(ImGearErrorCodes.imGearErrorUnsupportedColorSpaceCompressionForFormat, "The image is incompatible with the output format and/or compression.", (int) ImGearFormats.imGearFormatBTR, (int) compression);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", (int) ImGearFormats.BTR, (int) compression);
 				}
 				// The header is written before the pixel data because the encoders append to the
 				// stream directly after the 128 header bytes.
@@ -254,7 +254,7 @@ namespace ImageFormats
 
 				// Only two-dimensional G3 selects the 2D encoder. Every other compression,
 				// including none, is written as one-dimensional.
-				if (compression == ImGearCompressions.imGearCompressionCCITTG32D)
+				if (compression == ImGearCompressions.CCITT_G32D)
 				{
 					this.EncodeG32d(stream, page, prepareParam);
 				}
@@ -266,7 +266,7 @@ namespace ImageFormats
 		}
 		#endregion
 
-		private void  WriteHeader(ImGearRasterPage page, b.ImageStream stream, FormatOptions options, c.SavingParams prepareParam, ImGearCompressions compression)
+		private void  WriteHeader(ImGearRasterPage page, EndianStream stream, FormatOptions options, ConversionResult prepareParam, ImGearCompressions compression)
 		{
 			FormatHeader header = new FormatHeader();
 
@@ -287,12 +287,12 @@ namespace ImageFormats
 			// throws before any byte is written.
 			if (header.fh.Xres != 200)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.imGearErrorInvalidResolution, "Horizontal resolution is invalid for this output format.", (int) ImGearFormats.imGearFormatBTR, (int) header.fh.Xres);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_RESOLUTION_VALUE_FOR_FORMAT, "Horizontal resolution is invalid for this output format.", (int) ImGearFormats.BTR, (int) header.fh.Xres);
 			}
 
 			if (header.fh.Yres != 100 && header.fh.Yres != 200)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.imGearErrorInvalidResolution, "Vertical resolution is invalid for this output format.", (int) ImGearFormats.imGearFormatBTR, (int) header.fh.Yres);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_RESOLUTION_VALUE_FOR_FORMAT, "Vertical resolution is invalid for this output format.", (int) ImGearFormats.BTR, (int) header.fh.Yres);
 			}
 			
 			// The width and height are cast to 16 bits, so pages larger than 65535 pixels would
@@ -306,20 +306,20 @@ namespace ImageFormats
 			byte Storageformat = 0;
 			switch (compression)
 			{
-				case ImGearCompressions.imGearCompressionCCITTG3:
+				case ImGearCompressions.CCITT_G3:
 					Storageformat = 1;
 					break;
 
-				case ImGearCompressions.imGearCompressionNone:
+				case ImGearCompressions.NONE:
 					Storageformat = 1;
 					break;
 				
-				case ImGearCompressions.imGearCompressionCCITTG32D:
+				case ImGearCompressions.CCITT_G32D:
 					Storageformat = 2;
 					
 					break;
 
-				case ImGearCompressions.imGearCompressionCCITTG4:
+				case ImGearCompressions.CCITT_G4:
 						break;
 			}
 			header.fh.Storageformat = Storageformat;

@@ -1,5 +1,5 @@
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using ImageGear.Core;
 using ImageGear.Formats;
 
@@ -9,10 +9,10 @@ namespace ImageFormats
 	{
 		public RasterFormatCodec()
 		{
-			this.p();
+			this.RegisterFormat();
 		}
 
-		public override ImGearRasterPage CreatePage(FormatHeader formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			RasterHeader header = (RasterHeader)formatHeader;
 			int[] array = null;
@@ -55,7 +55,7 @@ namespace ImageFormats
 				imGearColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.RGB);
 				break;
 			default:
-				ImGearException.ThrowError(ImGearErrorCodes.InvalidBitDepth, "Invalid bit depth for format.", 38, (int)header.en);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_BITCOUNT_FOR_FORMAT, "Invalid bit depth for format.", 38, (int)header.en);
 				break;
 			}
 			ImGearRasterPage imGearRasterPage = new ImGearRasterPage((int)header.b, (int)header.c, imGearColorSpace, array, false);
@@ -64,14 +64,14 @@ namespace ImageFormats
 			return imGearRasterPage;
 		}
 
-		public override bool CanBeDetected(ImageStream igStream)
+		public override bool CanBeDetected(EndianStream igStream)
 		{
 			bool result = false;
 			if (!igStream.CheckLength(4L))
 			{
 				return result;
 			}
-			igStream.a(IGByteOrder.BigEndian);
+			igStream.a(IGByteOrder.BIG_ENDIAN);
 			int val = igStream.b9();
 			if (val == 1504078485)
 			{
@@ -80,36 +80,36 @@ namespace ImageFormats
 			return result;
 		}
 
-		public override FormatHeader DecodeHeader(ImageStream stream, int PageNum, bool ReadMetaData, FormatOptions frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			RasterHeader header = new RasterHeader();
 			header.ReadHeader(stream);
 			if (ReadMetaData)
 			{
-				header.a(new ImGearMetadataTree(ImGearMetadataFormats.SunRaster, 38));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.SunRaster, 0, header.em, ImGearNativeDataTypes.IGUInt32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.SunRaster, 1, header.b, ImGearNativeDataTypes.IGUInt32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.SunRaster, 2, header.c, ImGearNativeDataTypes.IGUInt32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.SunRaster, 3, header.en, ImGearNativeDataTypes.IGUInt32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.SunRaster, 4, header.e, ImGearNativeDataTypes.IGUInt32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.SunRaster, 5, header.f, ImGearNativeDataTypes.IGUInt32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.SunRaster, 6, header.g, ImGearNativeDataTypes.IGUInt32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.SunRaster, 7, header.h, ImGearNativeDataTypes.IGUInt32, true));
+				header.a(new ImGearMetadataTree(ImGearMetadataFormats.ImGearRAS, 38));
+				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 0, header.em, ImGearNativeDataTypes.UINT32, true));
+				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 1, header.b, ImGearNativeDataTypes.UINT32, true));
+				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 2, header.c, ImGearNativeDataTypes.UINT32, true));
+				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 3, header.en, ImGearNativeDataTypes.UINT32, true));
+				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 4, header.e, ImGearNativeDataTypes.UINT32, true));
+				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 5, header.f, ImGearNativeDataTypes.UINT32, true));
+				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 6, header.g, ImGearNativeDataTypes.UINT32, true));
+				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 7, header.h, ImGearNativeDataTypes.UINT32, true));
 			}
 			return header;
 		}
 
-		public override FormatOptions GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			return null;
 		}
 
-		public override int GetPageCount(ImageStream Stream, FormatOptions FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 		{
 			return 1;
 		}
 
-		private void EncodePixels(ImGearRasterPage page, ImageStream stream, RasterHeader header, SavingParams savingParams, ImGearCompressions compression)
+		private void EncodePixels(ImGearRasterPage page, EndianStream stream, RasterHeader header, ConversionResult savingParams, ImGearCompressions compression)
 		{
 			switch (header.en)
 			{
@@ -123,27 +123,27 @@ namespace ImageFormats
 				this.c(page, stream, savingParams, compression);
 				return;
 			default:
-				ImGearException.ThrowError(ImGearErrorCodes.UnhandledCase, "There is no encodor for this bit depth yet.", 38, (int)header.en);
+				ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "There is no encodor for this bit depth yet.", 38, (int)header.en);
 				return;
 			}
 		}
 
-		public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions)
+		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
-			using (SavingParams savingParams = base.a(page, frmtOptions, compression, saveOptions))
+			using (ConversionResult savingParams = base.a(page, frmtOptions, compression, saveOptions))
 			{
 				if (savingParams == null)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.CompressionMismatch, "The image is incompatible with the output format and/or compression.", 10, (int)compression);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 10, (int)compression);
 				}
-				stream.a(IGByteOrder.BigEndian);
+				stream.a(IGByteOrder.BIG_ENDIAN);
 				RasterHeader header = new RasterHeader();
 				header.d(page, stream, savingParams, compression);
 				this.EncodePixels(page, stream, header, savingParams, compression);
 			}
 		}
 
-		private void ReadRows1Bit(ImageStream stream, ImGearRasterPage page, RasterHeader header)
+		private void ReadRows1Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
 			BilevelDib dib = (BilevelDib)page.DIB;
 			int num = (int)((header.b + 7U) / 8U + (header.b + 7U) / 8U % 2U);
@@ -165,7 +165,7 @@ namespace ImageFormats
 			}
 		}
 
-		private void ReadRows4Bit(ImageStream stream, ImGearRasterPage page, RasterHeader header)
+		private void ReadRows4Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
 			RasterDib dib = (RasterDib)page.DIB;
 			int num = (int)((header.b + 1U) / 2U + (header.b + 1U) / 2U % 2U);
@@ -186,7 +186,7 @@ namespace ImageFormats
 			}
 		}
 
-		private void ReadRows8Bit(ImageStream stream, ImGearRasterPage page, RasterHeader header)
+		private void ReadRows8Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
 			RasterDib dib = (RasterDib)page.DIB;
 			int num = (int)(header.b + header.b % 2U);
@@ -205,7 +205,7 @@ namespace ImageFormats
 			}
 		}
 
-		private void ReadRows24Bit(ImageStream stream, ImGearRasterPage page, RasterHeader header)
+		private void ReadRows24Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
 			RasterDib dib = (RasterDib)page.DIB;
 			int num = (int)header.b * 3 + (int)(header.b * 3U % 2U);
@@ -231,7 +231,7 @@ namespace ImageFormats
 			}
 		}
 
-		private void ReadRows32Bit(ImageStream stream, ImGearRasterPage page, RasterHeader header)
+		private void ReadRows32Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
 			RasterDib dib = (RasterDib)page.DIB;
 			int num = (int)header.b * 4;
@@ -258,25 +258,25 @@ namespace ImageFormats
 			}
 		}
 
-		public override void DecodePixels(ImGearRasterPage page, ImageStream stream, FormatHeader UniHdr)
+		public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase UniHdr)
 		{
 			RasterHeader header = (RasterHeader)UniHdr;
 			header.es(stream, page, header);
 		}
 
-		private partial class RasterHeader : FormatHeader
+		private partial class RasterHeader : FormatInfoBase
 		{
 			public RasterHeader()
 			{
 				this.er = default(ImGearResolution);
-				this.er.Units = ImGearResolutionUnits.NoAbsoluteUnit;
+				this.er.Units = ImGearResolutionUnits.NO_ABS;
 				this.er.XNumerator = (this.er.YNumerator = 0);
 				this.er.XDenominator = (this.er.YDenominator = 1);
 			}
 
-			public void ReadHeader(ImageStream stream)
+			public void ReadHeader(EndianStream stream)
 			{
-				stream.a(IGByteOrder.BigEndian);
+				stream.a(IGByteOrder.BIG_ENDIAN);
 				this.em = (uint)stream.b9();
 				this.b = (uint)stream.b9();
 				this.c = (uint)stream.b9();
@@ -287,11 +287,11 @@ namespace ImageFormats
 				this.h = (uint)stream.b9();
 				if (this.f == 4U || this.f == 5U || this.f == 65535U)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.InvalidFormat, "Invalid format header type.", 38, (int)this.f);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid format header type.", 38, (int)this.f);
 				}
 				if (this.en != 1U && this.en != 4U && this.en != 8U && this.en != 24U && this.en != 32U)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.InvalidBitDepth, "Invalid bit depth for format.", 38, (int)this.en);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_BITCOUNT_FOR_FORMAT, "Invalid bit depth for format.", 38, (int)this.en);
 				}
 				switch (this.g)
 				{
@@ -353,14 +353,14 @@ namespace ImageFormats
 				{
 					if (this.f == 2U)
 					{
-						return ImGearCompressions.Rle8;
+						return ImGearCompressions.RLE;
 					}
-					return ImGearCompressions.None;
+					return ImGearCompressions.NONE;
 				}
 			}
 		}
 
-		private class RasterOptions : FormatOptions
+		private class RasterOptions : Codecs.FormatOptions
 		{
 			public RasterOptions()
 			{

@@ -3,52 +3,52 @@ using ImageGear.Formats;
 
 namespace ImageFormats
 {
-	internal class RasterPageCodec : c.RasterFormatBase
+	internal partial class RasterPageCodec : RasterFormatBase
 	{
-		private class PageHeader : c.__n4e07408562bedb8b60ce05c1
+		private partial class PageHeader : FormatInfoBase
 		{
 			public PageHeader()
 			{
 			}
 
-			public void WriteFields(global::b.ImageStream stream)
+			public void WriteFields(EndianStream stream)
 			{
-				stream.b(base.mt);
-				stream.b(base.b);
-				stream.b(base.c);
+				stream.WriteInt16(this.mt);
+				stream.WriteInt16(this.b);
+				stream.WriteInt16(this.c);
 			}
 
 			/// <summary>
 			/// Field order must match WriteFields: width, height, then the third field.
 			/// </summary>
-			public void ReadFields(global::b.ImageStream stream)
+			public void ReadFields(EndianStream stream)
 			{
-				base.mt = stream.a();
-				base.b = stream.a();
-				base.c = stream.a();
+				this.mt = stream.ReadInt16();
+				this.b = stream.ReadInt16();
+				this.c = stream.ReadInt16();
 			}
 
-			public override ImGearCompressions CommonCompression => ImGearCompressions.BYTE;
+			public override ImGearCompressions CommonCompression => ImGearCompressions.RLE;
 		}
 
-		private class FormatOptions : c.__n5feceb66ffc86f38d952786c
+		private class FormatOptions : Codecs.FormatOptions
 		{
 		}
 
-		public override c.SavingParams PrepareSavingParams(ImGearRasterPage page, c.__n5feceb66ffc86f38d952786c frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
-			arrayList.Add(new c.ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB, 8, 0, null));
-			c.SavingParams result = c.SavingParamsBuilder.a(page, arrayList, saveOptions, allocateBuffers);
+			arrayList.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, null));
+			ConversionResult result = RasterConversion.PrepareForSave(page, arrayList, saveOptions, allocateBuffers);
 			return result;
 		}
 
 		public RasterPageCodec()
 		{
-			p();
+			RegisterFormat();
 		}
 
-		public override ImGearRasterPage CreatePage(c.__n4e07408562bedb8b60ce05c1 formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			// The page is always 8-bit grey, one channel, with resolution left unset (units NONE,
 			// 0/1).
@@ -60,15 +60,15 @@ namespace ImageFormats
 			ImGearRasterPage result = null;
 			result = new ImGearRasterPage(obj.mt, obj.b, new ImGearColorSpace(ImGearColorSpaceIDs.Gy), array, false);
 			ImGearResolution imageResolution = default(ImGearResolution);
-			imageResolution.Units = ImGearResolutionUnits.NONE;
+			imageResolution.Units = ImGearResolutionUnits.NO_ABS;
 			imageResolution.XNumerator = (imageResolution.YNumerator = 0);
 			imageResolution.XDenominator = (imageResolution.YDenominator = 1);
 			result.DIB.ImageResolution = imageResolution;
-			result.Metadata.Child = (ImGearMetadataNode)((c.__n4e07408562bedb8b60ce05c1)obj).a();
+			result.Metadata.Child = (ImGearMetadataNode)((FormatInfoBase)obj).Metadata;
 			return result;
 		}
 
-		public override bool CanBeDetected(global::b.ImageStream igStream)
+		public override bool CanBeDetected(EndianStream igStream)
 		{
 			bool result = false;
 			// The header is three 16-bit fields, so at least six bytes are needed before reading
@@ -76,7 +76,7 @@ namespace ImageFormats
 			if (igStream.CheckLength(6L))
 			{
 				// Header fields are read little-endian; the same order must hold when writing.
-				igStream.a(IGByteOrder.LITTLE_ENDIAN);
+				igStream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 				PageHeader header = new PageHeader();
 				header.ReadFields(igStream);
 				// Detection accepts only a positive width and height up to 32767 (the signed
@@ -90,32 +90,32 @@ namespace ImageFormats
 			return result;
 		}
 
-		public override c.__n4e07408562bedb8b60ce05c1 DecodeHeader(global::b.ImageStream stream, int PageNum, bool ReadMetaData, c.__n5feceb66ffc86f38d952786c frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			PageHeader header = new PageHeader();
 			header.ReadFields(stream);
 			if (ReadMetaData)
 			{
-				((c.__n4e07408562bedb8b60ce05c1)header).a(new ImGearMetadataTree(ImGearMetadataFormats.RAW, 35));
-				((c.__n4e07408562bedb8b60ce05c1)header).a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.RAW, 1, header.b, ImGearNativeDataTypes.SHORT, true));
-				((c.__n4e07408562bedb8b60ce05c1)header).a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.RAW, 0, header.mt, ImGearNativeDataTypes.SHORT, true));
-				((c.__n4e07408562bedb8b60ce05c1)header).a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.RAW, 2, header.c, ImGearNativeDataTypes.SHORT, true));
+				((FormatInfoBase)header).Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearCUT, 35);
+				((FormatInfoBase)header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearCUT, 1, header.b, ImGearNativeDataTypes.INT16, true));
+				((FormatInfoBase)header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearCUT, 0, header.mt, ImGearNativeDataTypes.INT16, true));
+				((FormatInfoBase)header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearCUT, 2, header.c, ImGearNativeDataTypes.INT16, true));
 			}
 			return header;
 		}
 
-		public override c.__n5feceb66ffc86f38d952786c GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			return null;
 		}
 
-		public override int GetPageCount(global::b.ImageStream Stream, c.__n5feceb66ffc86f38d952786c FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 		{
 			// The format holds exactly one page.
 			return 1;
 		}
 
-		private void WriteHeader(ImGearRasterPage page, global::b.ImageStream stream)
+		private void WriteHeader(ImGearRasterPage page, EndianStream stream)
 		{
 			PageHeader header = new PageHeader();
 			// Width and height are cast to short, so dimensions above 32767 wrap and no longer
@@ -125,22 +125,22 @@ namespace ImageFormats
 			header.WriteFields(stream);
 		}
 
-		public override void WritePage(ImGearRasterPage page, global::b.ImageStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, c.__n5feceb66ffc86f38d952786c frmtOptions)
+		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
-			using (c.SavingParams savingParams = base.a(page, frmtOptions, compression, saveOptions))
+			using (ConversionResult savingParams = base.GetSavingParams(page, frmtOptions, compression, saveOptions))
 			{
 				// A null result means the page cannot be converted for this format, so saving
 				// stops before any header bytes are written.
 				if ((object)savingParams == null)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.FORMAT_NOT_SUPPORTED_COMPRESSION, "The image is incompatible with the output format and/or compression.", 35, (int)compression);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 35, (int)compression);
 				}
 				WriteHeader(page, stream);
 				a(page, stream, savingParams);
 			}
 		}
 
-		public override void DecodePixels(ImGearRasterPage igPage, global::b.ImageStream stream, c.__n4e07408562bedb8b60ce05c1 UniHdr)
+		public override void DecodePixels(ImGearRasterPage igPage, EndianStream stream, FormatInfoBase UniHdr)
 		{
 			for (int i = 0; i < igPage.DIB.Height; i++)
 			{
@@ -148,9 +148,9 @@ namespace ImageFormats
 				byte[] data = (byte[])raster.Content;
 				// Each row starts with its own 16-bit control word, which configures a fresh
 				// decoder for that row only.
-				ushort rleControl = (ushort)stream.a();
-				c.ba rowDecoder = new PackBufferRunRules(rleControl);
-				((c.RowReader)rowDecoder).ReadAndDecodeRow(stream, data, raster.Offset, igPage.DIB.Width);
+				ushort rleControl = (ushort)stream.ReadInt16();
+				RowDecoder rowDecoder = new PackBufferRunRules(rleControl);
+				((RowDecoder)rowDecoder).ReadAndDecodeRow(stream, data, raster.Offset, igPage.DIB.Width);
 				// When the row decoder reports no zero byte was seen, one extra byte follows the
 				// packed row and is consumed here so the next row's control word is read from the
 				// right position.

@@ -13,19 +13,19 @@ namespace ImageFormats
 	[SuppressMessage("Microsoft.Maintainability", "CA1506:AvoidExcessiveClassCoupling", Justification="ImageGear Conversion")]
 	[SuppressMessage("Microsoft.Maintainability", "CA1501:AvoidExcessiveInheritance", Justification="ImageGear Conversion")]
 	[SuppressMessage("Microsoft.Maintainability", "CA1502:AvoidExcessiveComplexity", Justification="ImageGear Conversion")]
-	internal class ScitexCodec : c.RasterFormatBase
+	internal class ScitexCodec : RasterFormatBase
 	{
-        public override c.SavingParams PrepareSavingParams(ImGearRasterPage page, c.FormatOptionsBase frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+        public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
             switch (compression)
             {
                 case ImGearCompressions.IG_COMP_NONE_CT:
-                case ImGearCompressions.IG_COMP_NONE:
+                case ImGearCompressions.NONE:
                     // Saving always goes through CMYK 32-bit at 8 bits per channel, whatever the
                     // source page format. Any other compression yields null, which WritePage turns
                     // into an incompatibility error.
                     ArrayList Suggested_Cts = new ArrayList();
-                    Suggested_Cts.Add(new c.ColorSpaceDescriptor(ImGearColorSpaceIDs.IG_CS_CMYK_32, 8, 0, null));
+                    Suggested_Cts.Add(new PixelFormat(ImGearColorSpaceIDs.CMYK, 8, 0, null));
                     return c.SavingParamsBuilder.Create(page, Suggested_Cts, saveOptions, allocateBuffers);
                 default:
                     return null;
@@ -49,7 +49,7 @@ namespace ImageFormats
 		/// <returns>
 		/// True if the data appears to be Scitex Continuous Tone.  False otherwise.
 		/// </returns>
-		public override bool CanBeDetected(b.ImageStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			// Scitex Continuous Tone files start with an 80 byte file name field.
 			// See if there is that much data available in the IGStream.
@@ -61,7 +61,7 @@ namespace ImageFormats
 			// Scitex native format if ALWAYS big endian,
 			// force endian order so reading in the proper information.
 
-			stream.SetByteOrder(IGByteOrder.IG_BYTEORDER_BIG_ENDIAN);
+			stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
 
 			// The first 80 bytes hold the file name. Detection requires a ".sct" name and the "CT"
 			// type code at offset 80, so CT files whose name field lacks that extension are not
@@ -75,7 +75,7 @@ namespace ImageFormats
 			{
 				// Check that the scitex type indicates a CT image
 
-				stream.Seek(80, IGSeekOrigin.IG_SEEK_SET);
+				stream.Seek(80, IGSeekOrigin.BEGIN);
 				b = stream.ReadBytes(2);
 				if(b[0] == (byte)'C' && 
 					b[1] == (byte)'T')
@@ -96,12 +96,12 @@ namespace ImageFormats
 		/// (width, height, bits per sample, clor space, and if accelerated) will be created.
 		/// </param>
 		/// <category>Decompression/Drawing</category>
-		public override ImGearRasterPage CreatePage(c.FixedHeaderBase header)
+		public override ImGearRasterPage CreatePage(FormatInfoBase header)
 		{
             // The page is always CMYK with four 8-bit channels, which matches the 4-byte output
             // pixels DecodePixels writes into.
             int[] Bits = {8, 8, 8, 8};
-			ImGearColorSpace ColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.IG_CS_CMYK_32);
+			ImGearColorSpace ColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.CMYK);
 			ScitexHeader Header = (ScitexHeader) header;
 
 			return new ImGearRasterPage(Header.PageInfo.WidthInPixels, Header.PageInfo.HeightInPixels, ColorSpace, Bits, false);
@@ -122,7 +122,7 @@ namespace ImageFormats
 		/// Integer representing the number of pages in the image data.
 		/// </returns>
 		/// <category>Decompression/Drawing</category>
-		public override int GetPageCount(b.ImageStream Stream, c.FormatOptionsBase FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 		{
 			// A Scitex CT file holds exactly one page.
 			return 1;
@@ -133,14 +133,14 @@ namespace ImageFormats
 		/// <summary>
 		/// Fills in the Scitex CT header for the page and writes it to the provided IGStream.
 		/// </summary>
-		private void WriteHeader(ImGearRasterPage Page, b.ImageStream igStream, int PageNum, ScitexOptions frmtOptionsTyped)
+		private void WriteHeader(ImGearRasterPage Page, EndianStream igStream, int PageNum, ScitexOptions frmtOptionsTyped)
 		{
 			ScitexHeader Header = new ScitexHeader();
 
 			// Fill in Native structures
-			if(igStream is b.IOImageStream)
+			if(igStream is EndianStream)
 			{
-				b.IOImageStream tmp = (b.IOImageStream) igStream;
+				EndianStream tmp = (EndianStream) igStream;
 				if(tmp.BaseIO is System.IO.FileStream)
 				{
 					string FileName = ((System.IO.FileStream) tmp.BaseIO).Name;
@@ -172,18 +172,18 @@ namespace ImageFormats
 
 			// Write the actual Scitex header
 
-			igStream.SetByteOrder(IGByteOrder.IG_BYTEORDER_BIG_ENDIAN);
+			igStream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
 
 			// The name is written as-is at offset 0, and the seek to 80 then fixes the type field
 			// position whatever the name length. A name longer than 80 bytes would be overwritten
 			// by the type and revision fields.
 			igStream.WriteBytes(Header.FileName);
-			igStream.Seek(80, IGSeekOrigin.IG_SEEK_SET);
+			igStream.Seek(80, IGSeekOrigin.BEGIN);
 			igStream.WriteShort((short) Header.ScitexType);
 			ScitexValueFormat.WriteInt(igStream, Header.Revision);
 			// The image header begins at 1024. The seek to 2048 after it leaves the stream where
 			// the pixel data starts, which WritePixels relies on.
-			igStream.Seek(1024, IGSeekOrigin.IG_SEEK_SET);
+			igStream.Seek(1024, IGSeekOrigin.BEGIN);
 			igStream.WriteByte(Header.PageInfo.UnitsOfMeasurement);
 			igStream.WriteByte(Header.PageInfo.NumColorSeparations);
 			igStream.WriteShort((short) Header.PageInfo.SeparationsBitMask);
@@ -192,7 +192,7 @@ namespace ImageFormats
 			ScitexValueFormat.WriteInt(igStream, Header.PageInfo.HeightInPixels);
 			ScitexValueFormat.WriteInt(igStream, Header.PageInfo.WidthInPixels);
 			igStream.WriteByte(Header.PageInfo.ScanDirection);
-			igStream.Seek(2048, IGSeekOrigin.IG_SEEK_SET);
+			igStream.Seek(2048, IGSeekOrigin.BEGIN);
 
 			// The header is stored in the options so that WritePixels can use the same dimensions
 			// and separation settings.
@@ -227,10 +227,10 @@ namespace ImageFormats
 		/// </param>
 		/// <category>Compression/Saving</category>
 		/// <exception cref="ImGearException">
-		/// Error ImGearErrorCodes.IG_ERR_INCOMPATIBLE is caused if the image
+		/// Error ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE is caused if the image
 		/// is incompatible with the output format and/or the requested compression.
 		/// </exception>
-		public override void WritePage(ImGearRasterPage Page, b.ImageStream igStream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, c.FormatOptionsBase frmtOptions)
+		public override void WritePage(ImGearRasterPage Page, EndianStream igStream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
 			// Will perform worst-case scenario; no metadata is written at all
 			// Thus, no metadata node is required.
@@ -241,16 +241,16 @@ namespace ImageFormats
 			// IG_COMP_NONE before the saving parameters are built.
 			if(Compression == ImGearCompressions.IG_COMP_NONE_CT)
 			{
-				Compression = ImGearCompressions.IG_COMP_NONE;
+				Compression = ImGearCompressions.NONE;
 			}
 
 			// A null result means the page cannot be converted to CMYK_32 with this compression,
 			// and the write is refused before anything reaches the stream.
-			using(c.SavingParams ConversionParams = base.CreateSavingParams(Page, frmtOptions, Compression, saveOptions))
+			using(ConversionResult ConversionParams = base.CreateSavingParams(Page, frmtOptions, Compression, saveOptions))
 			{
 				if(ConversionParams == null)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.IG_ERR_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", (int) ImGearMetadataFormats.IG_METADATA_SCITEX_CT, (int) Compression);
+					ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", (int) ImGearMetadataFormats.IG_METADATA_SCITEX_CT, (int) Compression);
 				}
 
 				// Write out the raster data
@@ -260,7 +260,7 @@ namespace ImageFormats
 
 		}
 
-        public override c.FormatOptionsBase GetOptions()
+        public override Codecs.FormatOptions GetOptions()
         {
             return new ScitexOptions();
         }
@@ -286,7 +286,7 @@ namespace ImageFormats
 		/// ImGearFixedHeader object for the ImGearRasterPage.
 		/// </returns>
 		/// <category>Decompression/Drawing</category>
-		public override c.FixedHeaderBase DecodeHeader(b.ImageStream igStream, int PageNum, bool ReadMetaData, c.FormatOptionsBase frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			ScitexHeader Header = new ScitexHeader();
 
@@ -294,7 +294,7 @@ namespace ImageFormats
 
 			// Read file header ---------------------------------------------------
 
-			igStream.Seek(80, IGSeekOrigin.IG_SEEK_SET);
+			igStream.Seek(80, IGSeekOrigin.BEGIN);
 
 			// Scitex Image Type
 			Header.ScitexType = (ScitexValueFormat.enumScitexTypes) igStream.ReadShort();
@@ -304,7 +304,7 @@ namespace ImageFormats
 
 			// Read image header ---------------------------------------------------
 
-			igStream.Seek(1024, IGSeekOrigin.IG_SEEK_SET);
+			igStream.Seek(1024, IGSeekOrigin.BEGIN);
 
 			Header.PageInfo.UnitsOfMeasurement = igStream.ReadByte();
 			Header.PageInfo.NumColorSeparations = igStream.ReadByte();
@@ -328,16 +328,16 @@ namespace ImageFormats
 			if(ReadMetaData == true)
 			{
 				// Add the Scitex specific information
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4100, Header.ScitexType, ImGearNativeDataTypes.IG_DATA_LONG, false));
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4101, Header.Revision, ImGearNativeDataTypes.IG_DATA_LONG, false));
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4102, Header.PageInfo.UnitsOfMeasurement, ImGearNativeDataTypes.IG_DATA_ULONG, false));
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4103, Header.PageInfo.NumColorSeparations, ImGearNativeDataTypes.IG_DATA_ULONG, false));
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4104, Header.PageInfo.SeparationsBitMask, ImGearNativeDataTypes.IG_DATA_USHORT, false));
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4105, Header.PageInfo.HeightInUnits, ImGearNativeDataTypes.IG_DATA_DOUBLE, false));
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4106, Header.PageInfo.WidthInUnits, ImGearNativeDataTypes.IG_DATA_DOUBLE, false));
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4107, Header.PageInfo.HeightInPixels, ImGearNativeDataTypes.IG_DATA_LONG, false));
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4108, Header.PageInfo.WidthInPixels, ImGearNativeDataTypes.IG_DATA_LONG, false));
-				((c.FixedHeaderBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4109, Header.PageInfo.ScanDirection, ImGearNativeDataTypes.IG_DATA_ULONG, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4100, Header.ScitexType, ImGearNativeDataTypes.INT32, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4101, Header.Revision, ImGearNativeDataTypes.INT32, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4102, Header.PageInfo.UnitsOfMeasurement, ImGearNativeDataTypes.UINT32, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4103, Header.PageInfo.NumColorSeparations, ImGearNativeDataTypes.UINT32, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4104, Header.PageInfo.SeparationsBitMask, ImGearNativeDataTypes.UINT16, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4105, Header.PageInfo.HeightInUnits, ImGearNativeDataTypes.DOUBLE, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4106, Header.PageInfo.WidthInUnits, ImGearNativeDataTypes.DOUBLE, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4107, Header.PageInfo.HeightInPixels, ImGearNativeDataTypes.INT32, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4108, Header.PageInfo.WidthInPixels, ImGearNativeDataTypes.INT32, false));
+				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4109, Header.PageInfo.ScanDirection, ImGearNativeDataTypes.UINT32, false));
 			}
 
 			return Header;
@@ -358,7 +358,7 @@ namespace ImageFormats
 		/// The ImGearFixedHeader object of this Scitex CT image.
 		/// </param>
 		/// <category>Decompression/Drawing</category>
-		public override void DecodePixels(ImGearRasterPage Page, b.ImageStream igStream, c.FixedHeaderBase Header)
+		public override void DecodePixels(ImGearRasterPage Page, EndianStream igStream, FormatInfoBase Header)
 		{
 			
 			int i, j, k, m;
@@ -381,7 +381,7 @@ namespace ImageFormats
 
 			if(HeaderTyped.PageInfo.NumColorSeparations > 4)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.IG_ERR_INTERNAL);
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE);
 			}
 
 			// The header dimensions drive every offset below, so they must describe the destination page
@@ -390,16 +390,16 @@ namespace ImageFormats
 				HeaderTyped.PageInfo.HeightInPixels != Page.DIB.Height ||
 				Page.DIB.BitDepth != 32)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.IG_ERR_INTERNAL);
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE);
 			}
 
 			// Move to the image data, should be degenerate case
-			m = (int)igStream.Seek(2048, IGSeekOrigin.IG_SEEK_SET);
+			m = (int)igStream.Seek(2048, IGSeekOrigin.BEGIN);
 			// Pixel data always starts at offset 2048, after the 1024-byte file header and the
 			// image header.
 			if(m != 2048)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.IG_ERR_SEEKFAIL);
+				ImGearException.ThrowError(ImGearErrorCodes.DATA_STREAM_INCOMPLETE);
 			}
 
 			// Scan lines are padded to an even width.
@@ -452,7 +452,7 @@ namespace ImageFormats
 				// indexed past its length.
 				if(Input == null || Input.Length != WritingOffset)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.IG_ERR_READFAIL);
+					ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS);
 				}
 
 				// The name is misleading: this is the output byte position of the current pixel,
@@ -512,11 +512,11 @@ namespace ImageFormats
 		/// Derived class of the ImGearFixedHeader for Scitex CT header wrapping.
 		/// </summary>
 		[SuppressMessage("Microsoft.Maintainability", "CA1501:AvoidExcessiveInheritance", Justification="ImageGear Conversion")]
-		private class ScitexHeader : c.FixedHeaderBase
+		private class ScitexHeader : FormatInfoBase
 		{
             public override ImGearCompressions CommonCompression
             {
-                get { return ImGearCompressions.IG_COMP_NONE; }
+                get { return ImGearCompressions.NONE; }
             }
 		}
 
@@ -525,7 +525,7 @@ namespace ImageFormats
         /// Derived class of the ImGearFormatOptions for Scitex CT header wrapping.
         /// </summary>
         [SuppressMessage("Microsoft.Maintainability", "CA1501:AvoidExcessiveInheritance", Justification="ImageGear Conversion")]
-        private class ScitexOptions : c.FormatOptionsBase
+        private class ScitexOptions : Codecs.FormatOptions
         {
         }
 

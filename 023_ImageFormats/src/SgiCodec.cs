@@ -6,27 +6,27 @@ namespace ImageFormats
 
 	internal partial class SgiCodec : RasterFormatBase
 	{
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, IGFormatFrameworkOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
-			if (compression == ImGearCompressions.Unknown)
-				compression = ImGearCompressions.Uncompressed;
+			if (compression == ImGearCompressions.AUTO)
+				compression = ImGearCompressions.NONE;
 
 			switch (compression)
 			{
-				case ImGearCompressions.Uncompressed:
+				case ImGearCompressions.NONE:
 				case ImGearCompressions.RLE:
 					{
 						SgiOptions options = (SgiOptions)frmtOptions;
-						options.RLEEnabled = compression != ImGearCompressions.Uncompressed;
+						options.RLEEnabled = compression != ImGearCompressions.NONE;
 
 						// creating list of supported input color spaces
 						System.Collections.ArrayList srcColorSpaces = new System.Collections.ArrayList();
-						srcColorSpaces.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.Gray, 8, 0, null));
-						srcColorSpaces.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.AGray, 8, 0, null));
-						srcColorSpaces.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB, 8, 0, null));
-						srcColorSpaces.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.ARGB, 8, 0, null));
+						srcColorSpaces.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 8, 0, null));
+						srcColorSpaces.Add(new PixelFormat(ImGearColorSpaceIDs.GyA, 8, 0, null));
+						srcColorSpaces.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, null));
+						srcColorSpaces.Add(new PixelFormat(ImGearColorSpaceIDs.RGBA, 8, 0, null));
 
-						SavingParams savingParams = SavingParamsBuilder.PrepareSavingParams(page, srcColorSpaces, saveOptions, allocateBuffers);
+						ConversionResult savingParams = RasterConversion.PrepareForSave(page, srcColorSpaces, saveOptions, allocateBuffers);
 						return savingParams;
 					}
 				default:
@@ -45,27 +45,27 @@ namespace ImageFormats
 		{
 		}
 
-		public override bool CanBeDetected(ImageStream stream)
+		public override bool CanBeDetected(EndianStream stream)
 		{
 			bool detected = false;
 
-			stream.SetByteOrder(IGByteOrder.BigEndianOrder);
+			stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 			if (stream.CheckLength(2))
 			{
-				short Magic = stream.readInt16();
+				short Magic = stream.ReadInt16();
 				if (Magic == 0x01DA)
 					detected = true;
 			}
-			stream.Seek(0, IGSeekOrigin.Begin);
+			stream.Seek(0, IGSeekOrigin.BEGIN);
 			return detected;
 		}
 
-		public override ImGearRasterPage CreatePage(IGFormatFrameworkHeader header)
+		public override ImGearRasterPage CreatePage(FormatInfoBase header)
 		{
 			int i;
 			SgiHeader Header = (SgiHeader)header;
-			ImGearResolution Resolution;
-			Resolution.Units = ImGearResolutionUnits.NoUnits;
+			ImGearResolution Resolution = new ImGearResolution();
+			Resolution.Units = ImGearResolutionUnits.NO_ABS;
 			Resolution.XNumerator = 0;
 			Resolution.XDenominator = 1;
 			Resolution.YNumerator = 0;
@@ -74,11 +74,11 @@ namespace ImageFormats
 			ImGearRasterPage dibPage = null;
 
 			Header.bpc = 0;
-			ImGearColorSpace colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Unknown);
+			ImGearColorSpace colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.NONE);
 			switch (Header.dim)
 			{
 				case 1:
-					colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.AGray);
+					colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.GyA);
 					Header.ysize = 1;
 					Header.zsize = 1;
 					break;
@@ -86,16 +86,16 @@ namespace ImageFormats
 					if (Header.zsize > 1)
 					{
 						Header.bpc = (ushort)(Header.zsize - 1);
-						colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.AGray);
+						colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.GyA);
 					}
 					else
-						colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Gray);
+						colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale);
 					break;
 				default:
 					if(Header.zsize == 2)
 					{
 						Header.bpc = (ushort)(Header.zsize - 1);
-						colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.AGray);
+						colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.GyA);
 						break;
 					}
 					else if(Header.zsize == 3)
@@ -108,7 +108,7 @@ namespace ImageFormats
 						if (Header.zsize > 3)
 						{
 							Header.bpc = (ushort)(Header.zsize - 3);
-							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.ARGB);
+							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.RGBA);
 						}
 						else
 						{
@@ -124,7 +124,7 @@ namespace ImageFormats
 			{
 				bpc[i] = 8;
 			}
-			if(colorSpace.Value != ImGearColorSpaceIDs.Unknown)
+			if(colorSpace.Value != ImGearColorSpaceIDs.NONE)
 			{
 				dibPage = new ImGearRasterPage(Header.xsize, Header.ysize, colorSpace, bpc, false);
 				dibPage.Metadata.Child = ((SgiHeader)Header).Metadata;
@@ -133,7 +133,7 @@ namespace ImageFormats
 			return dibPage;
 		}
 
-		public override int GetPageCount(ImageStream Stream, IGFormatFrameworkOptions FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 		{
 			return 1;
 		}
@@ -154,14 +154,14 @@ namespace ImageFormats
 			if (Node != null && Node is ImGearMetadataTree)
 			{
 				ImGearMetadataTree Root = (ImGearMetadataTree)Node;
-				if (Root.Format == ImGearMetadataFormats.SGI && Root.Tag == (int)ImGearMetadataFormats.SGI)
+				if (Root.Format == ImGearMetadataFormats.ImGearSGI && Root.Tag == (int)ImGearMetadataFormats.ImGearSGI)
 				{
 					foreach (ImGearMetadataNode item in Root.Children)
 					{
 						if (item is ImGearMetadataLeaf)
 						{
 							ImGearMetadataLeaf Entity = (ImGearMetadataLeaf)item;
-							if (Entity.Format != ImGearMetadataFormats.SGI)
+							if (Entity.Format != ImGearMetadataFormats.ImGearSGI)
 								break;
 							switch ((ImGearSGITagIDs)(Entity.Tag))
 							{
@@ -202,9 +202,9 @@ namespace ImageFormats
 			}
 		}
 
-		private void BuildHeader(ImGearRasterPage Page, ImageStream igStream, int PageNum, SgiOptions options, SavingParams savingParams)
+		private void BuildHeader(ImGearRasterPage Page, EndianStream igStream, int PageNum, SgiOptions options, ConversionResult savingParams)
 		{
-			igStream.SetByteOrder(IGByteOrder.BigEndianOrder);
+			igStream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 			int bpc, zsize;
 			bool alpha, gray;
 			SgiHeader Header = new SgiHeader();
@@ -237,30 +237,30 @@ namespace ImageFormats
 				int idx = path.LastIndexOf(@"\");
 				if (idx >= 0)
 				{
-					Header.imagename = ScitexValueFormat.StringToBytes(path.Remove(0, idx + 1));
+					Header.imagename = TextCodec.GetDefaultBytes(path.Remove(0, idx + 1));
 				}
 				else
 				{
-					Header.imagename = ScitexValueFormat.StringToBytes(path);
+					Header.imagename = TextCodec.GetDefaultBytes(path);
 				}
 			}
-			igStream.writeInt16((short)Header.magic);
-			igStream.writeInt8(Header.rle);
-			igStream.writeInt8(Header.bpp);
-			igStream.writeInt16((short)Header.dim);
-			igStream.writeInt16((short)Header.xsize);
-			igStream.writeInt16((short)Header.ysize);
-			igStream.writeInt16((short)Header.zsize);
-			igStream.writeInt32((Int32)Header.pixmin);
-			igStream.writeInt32((Int32)Header.pixmax);
+			igStream.WriteInt16((short)Header.magic);
+			igStream.WriteByteValue(Header.rle);
+			igStream.WriteByteValue(Header.bpp);
+			igStream.WriteInt16((short)Header.dim);
+			igStream.WriteInt16((short)Header.xsize);
+			igStream.WriteInt16((short)Header.ysize);
+			igStream.WriteInt16((short)Header.zsize);
+			igStream.WriteInt32((Int32)Header.pixmin);
+			igStream.WriteInt32((Int32)Header.pixmax);
 			PaddedWriteHelper.WritePadded(igStream, Header.dummy, 4);
 			PaddedWriteHelper.WritePadded(igStream, Header.imagename, 80);
-			igStream.writeInt32((Int32)Header.colormap);
+			igStream.WriteInt32((Int32)Header.colormap);
 			PaddedWriteHelper.WritePadded(igStream, Header.pad, 404);
 			options.Header = Header;
 		}
 
-		private static void RLECompress(ImageStream igStream, byte[] Dest)
+		private static void RLECompress(EndianStream igStream, byte[] Dest)
 		{
 			int run, i, Remainder;
 			int ByteCount = Dest.Length;
@@ -281,19 +281,19 @@ namespace ImageFormats
 					for (; Remainder > 0; Remainder -= 127)
 					{
 						byte count = (byte)(Remainder > 127 ? 127 : Remainder);
-						igStream.writeInt8((byte)(0x80 | count));
+						igStream.WriteByteValue((byte)(0x80 | count));
 						// copy non-repeating bytes to output stream
 						for (int j = 0; j < count; j++)
 						{
-							igStream.writeInt8(Dest[Offset++]);
+							igStream.WriteByteValue(Dest[Offset++]);
 						}
 					}
 					Remainder = i - run;
 					for (; Remainder > 0; Remainder -= 127)
 					{
 						byte count = (byte)(Remainder > 127 ? 127 : Remainder);
-						igStream.writeInt8(count);
-						igStream.writeInt8(Dest[Offset]);
+						igStream.WriteByteValue(count);
+						igStream.WriteByteValue(Dest[Offset]);
 						Offset += count;
 					}
 					ByteCount -= i;
@@ -305,21 +305,21 @@ namespace ImageFormats
 			for (; run > 0; run -= 127)
 			{
 				byte count = (byte)(run > 127 ? 127 : run);
-				igStream.writeInt8((byte)(0x80 | count));
+				igStream.WriteByteValue((byte)(0x80 | count));
 				// copy non-repeating bytes to output stream
 				for (int j = 0; j < count; j++)
 				{
-					igStream.writeInt8(Dest[Offset++]);
+					igStream.WriteByteValue(Dest[Offset++]);
 				}
 			}
 		}
 
-		public override void WritePage(ImGearRasterPage Page, ImageStream igStream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, IGFormatFrameworkOptions frmtOptions)
+		public override void WritePage(ImGearRasterPage Page, EndianStream igStream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
-			using (SavingParams savingParams = PrepareSavingParams(Page, frmtOptions, Compression, saveOptions))
+			using (ConversionResult savingParams = GetSavingParams(Page, frmtOptions, Compression, saveOptions))
 			{
 				if (savingParams == null)
-					ImGearException.ThrowError(ImGearErrorCodes.E_FORMATFRMWRK_UNSUPPORTED_COMPRESSIONS, "The image is incompatible with the output format and/or compression.", 18, (int)Compression);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 18, (int)Compression);
 
 				SgiOptions options = (SgiOptions)frmtOptions;
 				if (Compression == ImGearCompressions.RLE)
@@ -336,64 +336,64 @@ namespace ImageFormats
 			}
 		}
 
-		public override IGFormatFrameworkOptions GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			SgiOptions FrmtOptions = new SgiOptions();
 			return FrmtOptions;
 		}
 
-		public override IGFormatFrameworkHeader DecodeHeader(ImageStream igStream, int PageNum, bool ReadMetaData, IGFormatFrameworkOptions frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			SgiHeader Header = new SgiHeader();
-			igStream.SetByteOrder(IGByteOrder.BigEndianOrder);
-			Header.magic = (ushort)igStream.readInt16();
+			igStream.ByteOrder = IGByteOrder.BIG_ENDIAN;
+			Header.magic = (ushort)igStream.ReadInt16();
 			Header.rle = igStream.ReadByte();
 			Header.bpp = igStream.ReadByte();
-			Header.dim = (ushort)igStream.readInt16();
-			Header.xsize = (ushort)igStream.readInt16();
-			Header.ysize = (ushort)igStream.readInt16();
-			Header.zsize = (ushort)igStream.readInt16();
-			Header.pixmin = (UInt32)igStream.readInt32();
-			Header.pixmax = (UInt32)igStream.readInt32();
-			Header.dummy = igStream.ReadByteArrayChecked(4);
-			Header.imagename = igStream.ReadByteArrayChecked(80);
-			Header.colormap = (UInt32)igStream.readInt32();
-			Header.pad = igStream.ReadByteArrayChecked(404);
+			Header.dim = (ushort)igStream.ReadInt16();
+			Header.xsize = (ushort)igStream.ReadInt16();
+			Header.ysize = (ushort)igStream.ReadInt16();
+			Header.zsize = (ushort)igStream.ReadInt16();
+			Header.pixmin = (UInt32)igStream.ReadInt32();
+			Header.pixmax = (UInt32)igStream.ReadInt32();
+			Header.dummy = igStream.ReadBytes(4);
+			Header.imagename = igStream.ReadBytes(80);
+			Header.colormap = (UInt32)igStream.ReadInt32();
+			Header.pad = igStream.ReadBytes(404);
 			if (igStream.Position != 512)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.E_STREAM_INVALID_POSITION, "Invalid stream position.", (int)igStream.Position);
+				ImGearException.ThrowError(ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "Invalid stream position.", (int)igStream.Position);
 			}
 			if (Header.magic != 0x01DA)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.E_FORMATFRMWRK_INVALID_IMAGE, "Invalid file type.", (int)Header.magic);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid file type.", (int)Header.magic);
 			}
 			if (Header.colormap == 3)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.E_FORMATFRMWRK_INVALID_IMAGE, "Invalid color map.", (int)Header.colormap);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid color map.", (int)Header.colormap);
 			}
 			else
 			{
-				Header.Metadata = new ImGearMetadataTree((ImGearMetadataFormats.SGI), (int)ImGearMetadataFormats.SGI);
+				Header.Metadata = new ImGearMetadataTree((ImGearMetadataFormats.ImGearSGI), (int)ImGearMetadataFormats.ImGearSGI);
 				if (ReadMetaData)
 				{
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_MAGIC), (object)Header.magic, ImGearNativeDataTypes.UINT16, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_RLE), (object)Header.rle, ImGearNativeDataTypes.UINT8, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_BPP), (object)Header.bpp, ImGearNativeDataTypes.UINT8, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_DIM), (object)Header.dim, ImGearNativeDataTypes.UINT16, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_XSIZE), (object)Header.xsize, ImGearNativeDataTypes.UINT16, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_YSIZE), (object)Header.ysize, ImGearNativeDataTypes.UINT16, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_ZSIZE), (object)Header.zsize, ImGearNativeDataTypes.UINT16, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_PIXMIN), (object)Header.pixmin, ImGearNativeDataTypes.UINT32, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_PIXMAX), (object)Header.pixmax, ImGearNativeDataTypes.UINT32, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_DUMMY), (object)Header.dummy, ImGearNativeDataTypes.STRING, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_IMAGENAME), (object)Header.imagename, ImGearNativeDataTypes.STRING, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_COLORMAP), (object)Header.colormap, ImGearNativeDataTypes.UINT32, false));
-					((IGFormatFrameworkHeader)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.SGI), (int)(ImGearSGITagIDs.TAG_PAD), (object)Header.pad, ImGearNativeDataTypes.STRING, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_MAGIC), (object)Header.magic, ImGearNativeDataTypes.UINT16, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_RLE), (object)Header.rle, ImGearNativeDataTypes.UINT8, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_BPP), (object)Header.bpp, ImGearNativeDataTypes.UINT8, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_DIM), (object)Header.dim, ImGearNativeDataTypes.UINT16, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_XSIZE), (object)Header.xsize, ImGearNativeDataTypes.UINT16, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_YSIZE), (object)Header.ysize, ImGearNativeDataTypes.UINT16, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_ZSIZE), (object)Header.zsize, ImGearNativeDataTypes.UINT16, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_PIXMIN), (object)Header.pixmin, ImGearNativeDataTypes.UINT32, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_PIXMAX), (object)Header.pixmax, ImGearNativeDataTypes.UINT32, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_DUMMY), (object)Header.dummy, ImGearNativeDataTypes.STRING, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_IMAGENAME), (object)Header.imagename, ImGearNativeDataTypes.STRING, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_COLORMAP), (object)Header.colormap, ImGearNativeDataTypes.UINT32, false));
+					((FormatInfoBase)Header).Metadata.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)(ImGearMetadataFormats.ImGearSGI), (int)(ImGearSGITagIDs.TAG_PAD), (object)Header.pad, ImGearNativeDataTypes.STRING, false));
 				}
 			}
-			return (IGFormatFrameworkHeader)Header;
+			return (FormatInfoBase)Header;
 		}
-		private static void WriteRLEBytes(RowReader reader, ImageStream Stream, byte[] Dest, int count, int offset)
+		private static void WriteRLEBytes(RowDecoder reader, EndianStream Stream, byte[] Dest, int count, int offset)
 		{
 		}
 		private static void readByteRun(byte[] Src, byte[] Dest, int Remainder, int MaxCount)
@@ -443,7 +443,7 @@ namespace ImageFormats
 			}
 
 		}
-		private static void ReadPlanars(ImGearRasterPage Page, ImageStream igStream, IGFormatFrameworkHeader header)
+		private static void ReadPlanars(ImGearRasterPage Page, EndianStream igStream, FormatInfoBase header)
 		{
 			int i;
 			bool bRLEEnabled;
@@ -476,8 +476,8 @@ namespace ImageFormats
 				{
 					for (i = 0; i < Header.zsize; i++)
 					{
-						igStream.Seek(Header.StartLength[i * Header.ysize + Row], IGSeekOrigin.Begin);
-						values[i] = igStream.ReadByteArrayChecked((int)Header.LengthAddress[i * Header.ysize + Row]);
+						igStream.Seek(Header.StartLength[i * Header.ysize + Row], IGSeekOrigin.BEGIN);
+						values[i] = igStream.ReadBytes((int)Header.LengthAddress[i * Header.ysize + Row]);
 						readByteRun(values[i], value[i], values[i].Length, width);
 					}
 				}
@@ -487,8 +487,8 @@ namespace ImageFormats
 
 					for (i = 0; i < Header.zsize; i++)
 					{
-						value[i] = igStream.ReadByteArrayChecked(width);
-						igStream.Seek((long)(offset + i * width * Header.ysize), IGSeekOrigin.Begin);
+						value[i] = igStream.ReadBytes(width);
+						igStream.Seek((long)(offset + i * width * Header.ysize), IGSeekOrigin.BEGIN);
 					}
 				}
 				ImGearArrayRef Buffer = (ImGearArrayRef)Page.DIB.GetRaster(h - Row - 1);
@@ -500,7 +500,7 @@ namespace ImageFormats
 			}
 		}
 
-		private static void ReadInterleaved(ImGearRasterPage Page, ImageStream igStream, IGFormatFrameworkHeader header)
+		private static void ReadInterleaved(ImGearRasterPage Page, EndianStream igStream, FormatInfoBase header)
 		{
 			int i, j;
 			bool bRLEEnabled;
@@ -535,7 +535,7 @@ namespace ImageFormats
 				for (i = 0; i < Header.zsize; i++)
 				{
 					SGIreaders[i] = new RleRowReader(igStream);
-					igStream.Seek(width * Header.ysize, IGSeekOrigin.Current);
+					igStream.Seek(width * Header.ysize, IGSeekOrigin.CURRENT);
 				}
 			}
 			for (int row = 0; row < h; row++)
@@ -544,8 +544,8 @@ namespace ImageFormats
 				{
 					for (i = 0; i < Header.zsize; i++)
 					{
-						igStream.Seek(Header.StartLength[i * Header.ysize + row], IGSeekOrigin.Begin);
-						values[i] = igStream.ReadByteArrayChecked((int)Header.LengthAddress[i * Header.ysize + row]);
+						igStream.Seek(Header.StartLength[i * Header.ysize + row], IGSeekOrigin.BEGIN);
+						values[i] = igStream.ReadBytes((int)Header.LengthAddress[i * Header.ysize + row]);
 						readByteRun(values[i], (byte[])value[i], values[i].Length, width);
 					}
 				}
@@ -554,7 +554,7 @@ namespace ImageFormats
 					for (i = 0; i < Header.zsize; i++)
 					{
 						SGIreaders[i].SeekRowStart();
-						value[i] = SGIreaders[i].Stream.ReadByteArrayChecked(width);
+						value[i] = SGIreaders[i].Stream.ReadBytes(width);
 						SGIreaders[i].SeekRowEnd();
 					}
 				}
@@ -575,7 +575,7 @@ namespace ImageFormats
 				}
 			}
 		}
-		public override void DecodePixels(ImGearRasterPage Page, ImageStream igStream, IGFormatFrameworkHeader Header)
+		public override void DecodePixels(ImGearRasterPage Page, EndianStream igStream, FormatInfoBase Header)
 		{
 			int j, i;
 			ImGearRGBQuad[] values = null;
@@ -596,7 +596,7 @@ namespace ImageFormats
 				case 1:
 					break;
 				default:
-					ImGearException.ThrowError(ImGearErrorCodes.E_STREAM_INVALID_POSITION, "Invalid color map.", (int)bHeader.colormap);
+					ImGearException.ThrowError(ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "Invalid color map.", (int)bHeader.colormap);
 					break;
 			}
 
@@ -613,7 +613,7 @@ namespace ImageFormats
 				{
 					for (j = 0; j < bHeader.zsize; j++)
 					{
-						bHeader.StartLength[Address++] = (UInt32)igStream.readInt32();
+						bHeader.StartLength[Address++] = (UInt32)igStream.ReadInt32();
 					}
 				}
 				Address = 0;
@@ -621,7 +621,7 @@ namespace ImageFormats
 				{
 					for (j = 0; j < bHeader.zsize; j++)
 					{
-						bHeader.LengthAddress[Address++] = (UInt32)igStream.readInt32();
+						bHeader.LengthAddress[Address++] = (UInt32)igStream.ReadInt32();
 					}
 				}
 			}
@@ -635,7 +635,7 @@ namespace ImageFormats
 			}
 		}
 
-		private partial class SgiHeader : IGFormatFrameworkHeader
+		private partial class SgiHeader : FormatInfoBase
 		{
 			/// <summary>
 			/// Returns information about the types of compressions that can be used for this page (actually for this image format).
@@ -646,7 +646,7 @@ namespace ImageFormats
 				{
 					if (rle == 1)
 						return ImGearCompressions.RLE;
-					return ImGearCompressions.Uncompressed;
+					return ImGearCompressions.NONE;
 				}
 			}
 
@@ -655,7 +655,7 @@ namespace ImageFormats
 			}
 		}
 
-		private class SgiOptions : IGFormatFrameworkOptions
+		private partial class SgiOptions : Codecs.FormatOptions
 		{
 			public SgiOptions()
 			{

@@ -6,8 +6,8 @@ using System.Linq;
 using ImageGear.Core;
 using ImageGear.Formats;
 
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 namespace ImageFormats
 {
@@ -32,19 +32,19 @@ namespace ImageFormats
 
     #region RasterFormatBase interface methods
 
-    public override FormatOptions GetOptions()
+    public override Codecs.FormatOptions GetOptions()
     {
       TgaFormatOptions opts = new TgaFormatOptions();
       return opts;
     }
 
-    public override int GetPageCount(ImageStream Stream, FormatOptions FrmtOptions)
+    public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
     {
       return 1;
     }
 
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, 
-			FormatOptions frmtOptions, 
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, 
+			Codecs.FormatOptions frmtOptions, 
 			ImGearCompressions compression, 
 			ImGearSaveOptions saveOptions,
 			bool allocateBuffers)
@@ -52,18 +52,18 @@ namespace ImageFormats
       TgaFormatOptions opts = (TgaFormatOptions)frmtOptions;
 
       ArrayList supportedFormats = new ArrayList();
-      supportedFormats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.Pallette, 8, 0, null));
-      supportedFormats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB, 5, 0, null));
+      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 8, 0, null));
+      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 5, 0, null));
 
 				// RGB 16 bit BGRA
-      supportedFormats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGBPreAlpha,  new int[]{5,5,5,1}, null, ColorSpaceDescriptor.Default));
-      supportedFormats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGBA, new int[]{5,5,5,1}, null, ColorSpaceDescriptor.Default));
+      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBPA,  new int[]{5,5,5,1}, null, PixelFormat.Default));
+      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBA, new int[]{5,5,5,1}, null, PixelFormat.Default));
 
-      supportedFormats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGB, 8, 0, null));
-      supportedFormats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGBPreAlpha,  8, 0, null));
-      supportedFormats.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.RGBA, 8, 0, null));
+      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, null));
+      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBPA,  8, 0, null));
+      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBA, 8, 0, null));
 
-			SavingParams rslt = SavingParamsBuilder.Build(page, supportedFormats,
+			ConversionResult rslt = SavingParamsBuilder.Build(page, supportedFormats,
 				saveOptions, allocateBuffers);
 			return rslt;
 		}
@@ -129,7 +129,7 @@ namespace ImageFormats
         case ImGearColorSpaceIDs.RGBA:
           ext.AttributesType = 2;
           break;
-        case ImGearColorSpaceIDs.RGBPreAlpha:
+        case ImGearColorSpaceIDs.RGBPA:
           ext.AttributesType = 3;
           break;
         case ImGearColorSpaceIDs.IndAlpha:
@@ -138,7 +138,7 @@ namespace ImageFormats
       }
     }
 
-    void WriteFileExtension(ImageStream igStream, TgaHeader tga)
+    void WriteFileExtension(EndianStream igStream, TgaHeader tga)
     {
         igStream.WriteInt16((short) tga.fh.Extension.Size);
         igStream.WriteBytes( tga.fh.Extension.AuthorName);
@@ -170,7 +170,7 @@ namespace ImageFormats
     
     #region IgfBase methods
 
-    public override ImGearRasterPage CreatePage(FormatHeader formatHeader)
+    public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			TgaHeader tga = (TgaHeader)formatHeader;
 			ImGearRasterPage page = null;
@@ -178,15 +178,15 @@ namespace ImageFormats
 			ImGearResolution pageResolution = new ImGearResolution();
 			pageResolution.XDenominator = pageResolution.YDenominator = 1;
 			int[] bitsPerComponent = new int[]{8};
-			var colorSpaceRsltID = ImGearColorSpaceIDs.Unknown;
+			var colorSpaceRsltID = ImGearColorSpaceIDs.NONE;
 			if( (tga.NewTgaFormat) && (tga.fh.Foot.ExtensionOffset > 0) && (tga.fh.Extension.PixelNumerator > 0) )
 			{
-				pageResolution.Units = ImGearResolutionUnits.PixelsPerInch;
+				pageResolution.Units = ImGearResolutionUnits.INCHES;
 				pageResolution.XNumerator = pageResolution.YNumerator = tga.fh.Extension.PixelNumerator;
 			}
             else
             {
-                pageResolution.Units = ImGearResolutionUnits.None;
+                pageResolution.Units = ImGearResolutionUnits.NO_ABS;
 				pageResolution.XNumerator = pageResolution.YNumerator = 0;
             }
             
@@ -194,19 +194,19 @@ namespace ImageFormats
 			if( tga.fh.Title.PixelDepth == 1 ) 
 			{
 				bitsPerComponent = new[]{1}; 
-				colorSpaceRsltID = ImGearColorSpaceIDs.Gray;
+				colorSpaceRsltID = ImGearColorSpaceIDs.Grayscale;
 			}
 			else if( tga.fh.Title.PixelDepth <= 8 ) 
 			{
 				bitsPerComponent = new int[]{tga.fh.Title.PixelDepth};
-				colorSpaceRsltID = ImGearColorSpaceIDs.Pallette; 
+				colorSpaceRsltID = ImGearColorSpaceIDs.Indexed; 
 			}
             else if(tga.fh.Title.PixelDepth < 15
                     || (tga.fh.Title.PixelDepth == 16 && tga.fh.Title.ImageType == 0x03
                         || tga.fh.Title.PixelDepth == 15 && tga.fh.Title.ImageType == 0x03) )
             {
                 bitsPerComponent = new int[] {tga.fh.Title.PixelDepth}; 
-                colorSpaceRsltID = ImGearColorSpaceIDs.Gray;
+                colorSpaceRsltID = ImGearColorSpaceIDs.Grayscale;
             }
             else if( tga.fh.Title.PixelDepth == 16 || tga.fh.Title.PixelDepth == 15)
             {
@@ -220,13 +220,13 @@ namespace ImageFormats
                     colorSpaceRsltID= ImGearColorSpaceIDs.RGBA;
                     break;
                   case 3:
-                    colorSpaceRsltID= ImGearColorSpaceIDs.RGBPreAlpha;
+                    colorSpaceRsltID= ImGearColorSpaceIDs.RGBPA;
                     break;
                   case 4:
                     colorSpaceRsltID= ImGearColorSpaceIDs.IndAlpha;
                     break;
                   default:
-                    colorSpaceRsltID= ImGearColorSpaceIDs.RGBPreAlpha;
+                    colorSpaceRsltID= ImGearColorSpaceIDs.RGBPA;
                     break;
                 }
               }
@@ -244,7 +244,7 @@ namespace ImageFormats
             else if( tga.fh.Title.PixelDepth == 32 )
             {
               bitsPerComponent = new int[]{8,8,8,8};
-              colorSpaceRsltID = ImGearColorSpaceIDs.RGBPreAlpha;
+              colorSpaceRsltID = ImGearColorSpaceIDs.RGBPA;
             }
 
             page = new ImGearRasterPage(tga.fh.Title.ImageWidth,tga.fh.Title.ImageHeight,
@@ -254,13 +254,13 @@ namespace ImageFormats
             return page;
 		}
 		
-        public override bool CanBeDetected(ImageStream igStream)
+        public override bool CanBeDetected(EndianStream igStream)
         {
             if(!igStream.CheckLength(18))
                 return false;
             byte[] signatureBuf = new byte[18];
-            igStream.SetByteOrder(IGByteOrder.LittleEndian);
-            igStream.Seek(-18, IGSeekOrigin.End);
+            igStream.SetByteOrder(IGByteOrder.LITTLE_ENDIAN);
+            igStream.Seek(-18, IGSeekOrigin.END);
             igStream.Read(signatureBuf, 0, signatureBuf.Length);
             byte[] sign = AsciiConverter.ToAsciiBytes(sSignature);
             bool bRes = false;
@@ -270,7 +270,7 @@ namespace ImageFormats
             else if( igStream.Length > mThumbnailCheckSize)
             {
                 signatureBuf = new byte[mThumbnailCheckSize];
-                igStream.Seek(0,IGSeekOrigin.Begin);
+                igStream.Seek(0,IGSeekOrigin.BEGIN);
                 igStream.Read(signatureBuf, 0, signatureBuf.Length);
 
                 switch(signatureBuf[2])
@@ -308,221 +308,221 @@ namespace ImageFormats
 
         ImGearMetadataTree GetMetadataTree( TgaTitle title )
         {
-            ImGearMetadataTree retTree = new ImGearMetadataTree(ImGearMetadataFormats.Tga, 
+            ImGearMetadataTree retTree = new ImGearMetadataTree(ImGearMetadataFormats.ImGearTGA, 
                 1);
 
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 2, (byte) title.IdLength, 
-                ImGearNativeDataTypes.TYPE_BYTE, true)); 
+                ImGearNativeDataTypes.UINT8, true)); 
             
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 3, (byte) title.ColorMapType, 
-                ImGearNativeDataTypes.TYPE_BYTE,
+                ImGearNativeDataTypes.UINT8,
                 true)); 
             
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 4, (byte) title.ImageType, 
-                ImGearNativeDataTypes.TYPE_BYTE,
+                ImGearNativeDataTypes.UINT8,
                 true)); 
             
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 5, (ushort) title.ColorMapIndex,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 6, (ushort) title.ColorMapLength,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 7, (byte) title.ColorMapEntrySize, 
-                ImGearNativeDataTypes.TYPE_BYTE,
+                ImGearNativeDataTypes.UINT8,
                 true)); 
             
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 8, (ushort) title.X_Origin,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 9, (ushort) title.Y_Origin,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 10, (ushort) title.ImageWidth,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 11, (ushort) title.ImageHeight,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 12, (byte) title.PixelDepth,
-                ImGearNativeDataTypes.TYPE_BYTE,
+                ImGearNativeDataTypes.UINT8,
                 true)); 
             
             retTree.Children.Add(new ImGearMetadataLeaf( retTree.Format, 
                 13, (byte)title.ImagDesc, 
-                ImGearNativeDataTypes.TYPE_BYTE,
+                ImGearNativeDataTypes.UINT8,
                 false)); 
             return retTree;
         }
         ImGearMetadataTree GetMetadataTree( TgaFooter foot )
         {
             ImGearMetadataTree footersTree = new ImGearMetadataTree(
-                ImGearMetadataFormats.Tga, 14);
+                ImGearMetadataFormats.ImGearTGA, 14);
         
             footersTree.Children.Add(new ImGearMetadataLeaf( footersTree.Format, 
                 15, (uint)foot.ExtensionOffset,
-                ImGearNativeDataTypes.TYPE_UNT32,
+                ImGearNativeDataTypes.UINT32,
                 true)); 
       
             footersTree.Children.Add(new ImGearMetadataLeaf( footersTree.Format, 
                 16, (uint)foot.DeveloperOffset, 
-                ImGearNativeDataTypes.TYPE_UNT32,
+                ImGearNativeDataTypes.UINT32,
                 true)); 
       
             footersTree.Children.Add(new ImGearMetadataLeaf( footersTree.Format, 
                 17, foot.Signature, 
-                ImGearNativeDataTypes.TYPE_NATIVE_ARRAY_OF_BYTE, true));
+                ImGearNativeDataTypes.RAW_DATA, true));
             return footersTree;
         }
 
         ImGearMetadataTree GetMetadataTree(TgaExtension ext)
         {
-            ImGearMetadataTree extTree = new ImGearMetadataTree(ImGearMetadataFormats.Tga, 
+            ImGearMetadataTree extTree = new ImGearMetadataTree(ImGearMetadataFormats.ImGearTGA, 
             18);
 
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 119, ext.Size,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); //Extension size (should be 495 bytes)
 
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 20, (byte[]) ext.AuthorName, 
-                ImGearNativeDataTypes.TYPE_NATIVE_ARRAY_OF_BYTE,
+                ImGearNativeDataTypes.RAW_DATA,
                 true)); //Author name
 
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 21, (byte[]) ext.AuthorComment, 
-                ImGearNativeDataTypes.TYPE_NATIVE_ARRAY_OF_BYTE,
+                ImGearNativeDataTypes.RAW_DATA,
                 true)); //Author comments (4 lines of 80+null terminator)
 
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 22, (ushort) ext.StampMonth,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 23, (ushort) ext.StampDay,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 24, (ushort) ext.StampYear,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); //set to time that image was saved, 0 values ifunknown
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 25, (ushort) ext.StampHour,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 26, (ushort) ext.StampMinute, 
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 27, (ushort) ext.StampSecond, 
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 28, (byte[]) ext.JobName, 
-                ImGearNativeDataTypes.TYPE_NATIVE_ARRAY_OF_BYTE,
+                ImGearNativeDataTypes.RAW_DATA,
                 true)); //Job name/ID (as reference to job database)
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 29, (ushort) ext.JobHour,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 30, (ushort) ext.JobMinute,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 31, (ushort) ext.JobSecond, 
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 32, (byte[])ext.SoftwareId, 
-                ImGearNativeDataTypes.TYPE_NATIVE_ARRAY_OF_BYTE,
+                ImGearNativeDataTypes.RAW_DATA,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 33, ext.VersionNumber, 
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 34, (byte) ext.VersionLetter, 
-                ImGearNativeDataTypes.TYPE_BYTE,
+                ImGearNativeDataTypes.UINT8,
                 true)); 
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 35, ext.KeyColor, 
-                ImGearNativeDataTypes.TYPE_UNT32,
+                ImGearNativeDataTypes.UINT32,
                 true)); //Associated colour for operation (if needed)
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 36, (ushort) ext.PixelNumerator, 
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 37, (ushort) ext.PixelDenominator, 
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 38, (ushort) ext.GammaNumerator,
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 39, (ushort) ext.GammaDenominator, 
-                ImGearNativeDataTypes.TYPE_UNT16,
+                ImGearNativeDataTypes.UINT16,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 40, (uint) ext.ColorOffset,
-                ImGearNativeDataTypes.TYPE_UNT32,
+                ImGearNativeDataTypes.UINT32,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 41, (uint) ext.StampOffset, 
-                ImGearNativeDataTypes.TYPE_UNT32,
+                ImGearNativeDataTypes.UINT32,
                 true)); 
             
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 42, (uint) ext.ScanOffset,
-                ImGearNativeDataTypes.TYPE_UNT32,
+                ImGearNativeDataTypes.UINT32,
                 true)); 
        
             extTree.Children.Add(new ImGearMetadataLeaf( extTree.Format, 
                 43, (byte) ext.AttributesType, 
-                ImGearNativeDataTypes.TYPE_BYTE, true)); //Alpha channel data type
+                ImGearNativeDataTypes.UINT8, true)); //Alpha channel data type
 
             return extTree;
         }
         
-        private void DecodeTgaColormapData(TgaHeader tga, ImageStream igStream)
+        private void DecodeTgaColormapData(TgaHeader tga, EndianStream igStream)
         {
             try
             {
-                igStream.Seek(tga.fh.Extension.ColorOffset, IGSeekOrigin.Begin);
+                igStream.Seek(tga.fh.Extension.ColorOffset, IGSeekOrigin.BEGIN);
                 int[] colormap = new int[1024];
                 for (int i=0; i < colormap.Length; i++)
                     colormap[i] = igStream.ReadInt16();
@@ -533,11 +533,11 @@ namespace ImageFormats
             }
         }
         
-        private void DecodeTgaStampData(TgaHeader tga, ImageStream igStream)
+        private void DecodeTgaStampData(TgaHeader tga, EndianStream igStream)
         {
             try
             {
-                igStream.Seek(tga.fh.Extension.StampOffset, IGSeekOrigin.Begin);
+                igStream.Seek(tga.fh.Extension.StampOffset, IGSeekOrigin.BEGIN);
                 tga.fh.Extension.StampWidth = (byte)igStream.ReadByte();
                 tga.fh.Extension.StampHeight = (byte)igStream.ReadByte();
                 int sizeInBytes = tga.fh.Extension.StampWidth * tga.fh.Extension.StampHeight * 
@@ -549,11 +549,11 @@ namespace ImageFormats
             {
             }
         }
-        private void DecodeTgaNKLIDData(TgaHeader tga, ImageStream igStream)
+        private void DecodeTgaNKLIDData(TgaHeader tga, EndianStream igStream)
         {
             try
             {
-                igStream.Seek(tga.fh.Extension.ScanOffset, IGSeekOrigin.Begin);
+                igStream.Seek(tga.fh.Extension.ScanOffset, IGSeekOrigin.BEGIN);
                 long[] scanLineTable = new long[tga.fh.Title.ImageHeight];
                 for (int i=0; i < scanLineTable.Length; i++)
                     scanLineTable[i] = igStream.ReadInt32();
@@ -562,11 +562,11 @@ namespace ImageFormats
             {
             }
         }
-        private void DecodeTgaExtension(TgaHeader tga, ImageStream igStream, bool readMetaData)
+        private void DecodeTgaExtension(TgaHeader tga, EndianStream igStream, bool readMetaData)
         {
             try
             {
-                igStream.Seek(tga.fh.Foot.ExtensionOffset, IGSeekOrigin.Begin);
+                igStream.Seek(tga.fh.Foot.ExtensionOffset, IGSeekOrigin.BEGIN);
                 tga.fh.Extension.Size = igStream.ReadInt16();
                 
                 byte[] AuthorName = new byte[41];
@@ -614,11 +614,11 @@ namespace ImageFormats
             {
             }
         }
-        private void DecodeTgaDeveloperData(TgaHeader tga, ImageStream igStream)
+        private void DecodeTgaDeveloperData(TgaHeader tga, EndianStream igStream)
         {
             try
             {
-                igStream.Seek(tga.fh.Foot.DeveloperOffset, IGSeekOrigin.Begin);
+                igStream.Seek(tga.fh.Foot.DeveloperOffset, IGSeekOrigin.BEGIN);
                 tga.fh.Developer.NumberOfTags = igStream.ReadInt16(); //number of 10-entry 
                                                                //tag directories
                 if (tga.fh.Developer.NumberOfTags < 0)
@@ -634,11 +634,11 @@ namespace ImageFormats
                         || (long)tagsList[i].TagOffset + (long)tagsList[i].TagSize > tga.FileEndPosition)
                         throw new EndOfStreamException();
                     tagDataOffset = igStream.Position;
-                    igStream.Seek(tagsList[i].TagOffset, IGSeekOrigin.Begin);
+                    igStream.Seek(tagsList[i].TagOffset, IGSeekOrigin.BEGIN);
                     byte[] tagData = new byte[tagsList[i].TagSize];
                     tagData = igStream.Read(tagData.Length);
                     tagsList[i].TagData = tagData;
-                    igStream.Seek(tagDataOffset, IGSeekOrigin.Begin);
+                    igStream.Seek(tagDataOffset, IGSeekOrigin.BEGIN);
                 }
                 tga.fh.Developer.TagsList = tagsList;
             }
@@ -648,7 +648,7 @@ namespace ImageFormats
         }
 
         
-        private ImGearRGBQuad[] DecodePaletteData(TgaHeader tga, ImageStream igStream)
+        private ImGearRGBQuad[] DecodePaletteData(TgaHeader tga, EndianStream igStream)
         {
             ImGearRGBQuad[] tempPalette = new ImGearRGBQuad[256];
             tempPalette = new ImGearRGBQuad[256];
@@ -726,16 +726,16 @@ namespace ImageFormats
         #endregion
         #region body
         
-        public override FormatHeader DecodeHeader(ImageStream igStream, 
+        public override FormatInfoBase DecodeHeader(EndianStream igStream, 
                                                                 int PageNum, bool ReadMetaData, 
-                                                                FormatOptions frmtOptions)
+                                                                Codecs.FormatOptions frmtOptions)
 
 		{
       
             TgaHeader tga = new TgaHeader();
-			igStream.Seek(0, IGSeekOrigin.End);
+			igStream.Seek(0, IGSeekOrigin.END);
 			tga.FileEndPosition = igStream.Position;
-			igStream.Seek(0, IGSeekOrigin.Begin);
+			igStream.Seek(0, IGSeekOrigin.BEGIN);
 
 			tga.fh.Title.IdLength           = (byte)igStream.ReadByte();  
 			tga.fh.Title.ColorMapType       = (byte)igStream.ReadByte();
@@ -751,7 +751,7 @@ namespace ImageFormats
 			tga.fh.Title.ImagDesc           = (byte)igStream.ReadByte();
             if(ReadMetaData)
             {
-                tga.SetMetadataTree( new ImGearMetadataTree( ImGearMetadataFormats.Tga, 
+                tga.SetMetadataTree( new ImGearMetadataTree( ImGearMetadataFormats.ImGearTGA, 
                     19));
                 tga.GetMetadataTree().Children.Add(this.GetMetadataTree(tga.fh.Title));
             }
@@ -766,7 +766,7 @@ namespace ImageFormats
 
 			tga.SetPaletteData(DecodePaletteData(tga, igStream));
 			tga.TgaDataOffset = igStream.Position;
-			igStream.Seek(-26, IGSeekOrigin.End);
+			igStream.Seek(-26, IGSeekOrigin.END);
 			tga.fh.Foot.ExtensionOffset = (uint)igStream.ReadInt32();
 			tga.fh.Foot.DeveloperOffset = (uint)igStream.ReadInt32();
 			string t_sign = this.sSignature;
@@ -800,10 +800,10 @@ namespace ImageFormats
 			} 
             return tga;
 		}
-		public override void DecodePixels(ImGearRasterPage igPage, ImageStream igStream, FormatHeader UniHdr)
+		public override void DecodePixels(ImGearRasterPage igPage, EndianStream igStream, FormatInfoBase UniHdr)
 		{
 			TgaHeader tga= (TgaHeader)UniHdr;		
-			igStream.Seek(tga.TgaDataOffset, IGSeekOrigin.Begin);
+			igStream.Seek(tga.TgaDataOffset, IGSeekOrigin.BEGIN);
 			ImGearDIB igBitmap = igPage.DIB;
 
             RowReader decoder = null;
@@ -819,7 +819,7 @@ namespace ImageFormats
       int scanlineSz = tga.fh.Title.PixelDepth == 1 ? (igBitmap.Width + 7) / 8 : igBitmap.Width * bytesPerPixel;
       
       byte[] rowData8 = new byte[scanlineSz];
-      decoder = new RowDecoder(ImGearFormats.Tga, bytesPerPixel);
+      decoder = new RowDecoder(ImGearFormats.TGA, bytesPerPixel);
 			for(int j = 0; j < igBitmap.Height; j++)
 			{
                 int rowNum;
@@ -845,7 +845,7 @@ namespace ImageFormats
 				}
 				catch(EndOfStreamException)
 				{
-					ImGearWarning.Add(ImGearErrorCodes.READ_ERROR, "Can't read pixel data.");
+					ImGearWarning.Add(ImGearErrorCodes.CANT_READ_PIXELS, "Can't read pixel data.");
 				}
 
 				switch (tga.fh.Title.PixelDepth)
@@ -869,7 +869,7 @@ namespace ImageFormats
                     case 0x10:  //16 bit 5R5G5B1 format (B5G5R1)
                         {
                             short[] srcPxRow = ByteArrayUtil.ToInt16Array(rowData8.Length / 2, rowData8, 0, 
-                                IGByteOrder.LittleEndian);
+                                IGByteOrder.LITTLE_ENDIAN);
     
                             // since this is little endian image, I can read this as a 
                             //"native ushort" Since then An UINT 16 bit is just the same as a 
@@ -887,7 +887,7 @@ namespace ImageFormats
                             
                             int s=0;
                             
-                            if(igBitmap.ColorSpace.Value == ImGearColorSpaceIDs.Gray)
+                            if(igBitmap.ColorSpace.Value == ImGearColorSpaceIDs.Grayscale)
                             {
                               Array.Copy(srcPxRow, 0, destRow16, lineRef.Offset, tga.fh.Title.ImageWidth);
                             }
@@ -955,15 +955,15 @@ namespace ImageFormats
             }
 		}
 
-    public override ThumbnailHeader DecodeThumbnailHeader(ImageStream stream, int pageNum, 
-          bool readMetaData, FormatOptions frmtOptions)
+    public override BasicFormatInfo DecodeThumbnailHeader(EndianStream stream, int pageNum, 
+          bool readMetaData, Codecs.FormatOptions frmtOptions)
     {
       TgaThumbnailHeader tga = new TgaThumbnailHeader();
       tga.m_TGAHeader = (TgaHeader)DecodeHeader(stream, pageNum, false, frmtOptions);
       
       if(tga.m_TGAHeader.fh.Extension.StampOffset > 0)
       {
-        stream.Seek(tga.m_TGAHeader.fh.Extension.StampOffset, IGSeekOrigin.Begin);
+        stream.Seek(tga.m_TGAHeader.fh.Extension.StampOffset, IGSeekOrigin.BEGIN);
         tga.m_TGAHeader.fh.Title.ImageWidth = (byte)stream.ReadByte();
         tga.m_TGAHeader.fh.Title.ImageHeight = (byte)stream.ReadByte();
         tga.m_TGAHeader.TgaDataOffset = stream.Position;
@@ -971,7 +971,7 @@ namespace ImageFormats
         if (tga.m_TGAHeader.fh.Title.ImageType > 8 && tga.m_TGAHeader.fh.Title.ImageType < 12)
           tga.m_TGAHeader.fh.Title.ImageType -= 8;
 
-        tga.m_TGAHeader.SetMetadataTree( new ImGearMetadataTree( ImGearMetadataFormats.Tga, 
+        tga.m_TGAHeader.SetMetadataTree( new ImGearMetadataTree( ImGearMetadataFormats.ImGearTGA, 
           19));
         tga.SetMetadataTree(tga.m_TGAHeader.GetMetadataTree());
       }
@@ -980,7 +980,7 @@ namespace ImageFormats
       return tga;
     }
 
-    public override ImGearRasterPage CreateThumbnailPage(ThumbnailHeader UniHdr)
+    public override ImGearRasterPage CreateThumbnailPage(BasicFormatInfo UniHdr)
     {
       ImGearRasterPage page = null;
       if(UniHdr != null)
@@ -991,8 +991,8 @@ namespace ImageFormats
       return page;
     }
 
-    public override void DecodeThumbnailPixels(ImGearRasterPage page, ImageStream stream,
-                                               ThumbnailHeader UniHdr)
+    public override void DecodeThumbnailPixels(ImGearRasterPage page, EndianStream stream,
+                                               BasicFormatInfo UniHdr)
     {
       if(UniHdr != null)
       { 
@@ -1004,22 +1004,22 @@ namespace ImageFormats
     #endregion
 
     #region header class
-    public partial class TgaHeader : FormatHeader
+    public partial class TgaHeader : FormatInfoBase
     {
         public override ImGearCompressions CommonCompression
         {
           get
           {
-            ImGearCompressions rlsCompr = ImGearCompressions.Unknown;
+            ImGearCompressions rlsCompr = ImGearCompressions.AUTO;
             switch(fh.Title.ImageType) 
             {
               case 9 :
               case 10:
               case 11:
-                  rlsCompr = ImGearCompressions.Rle;
+                  rlsCompr = ImGearCompressions.RLE;
                   break;
               default:
-                  rlsCompr = ImGearCompressions.None;
+                  rlsCompr = ImGearCompressions.NONE;
                   break;
             }
             return rlsCompr;
@@ -1028,11 +1028,11 @@ namespace ImageFormats
     }
     #endregion
     #region save options class
-    public class TgaFormatOptions : FormatOptions
+    public class TgaFormatOptions : Codecs.FormatOptions
     {
     }
     #endregion
-    public partial class TgaThumbnailHeader : ThumbnailHeader
+    public partial class TgaThumbnailHeader : BasicFormatInfo
     {
       public override ImGearCompressions CommonCompression
       {

@@ -1,6 +1,6 @@
 using System.Collections;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using ImageGear.Core;
 using ImageGear.Formats;
 
@@ -9,23 +9,23 @@ namespace ImageFormats;
 
 internal partial class VersionedRasterCodec : RasterFormatBase
 {
-  public override SavingParams PrepareSavingParams(
+  public override ConversionResult PrepareSavingParams(
     ImGearRasterPage page,
-    FormatOptionsBase frmtOptions,
+    Codecs.FormatOptions frmtOptions,
     ImGearCompressions compression,
     ImGearSaveOptions saveOptions,
     bool allocateBuffers)
   {
-    SavingParams preparedSaveParams = SavingParamsBuilder.a((ImGearPage) page, new ArrayList()
+    ConversionResult preparedSaveParams = SavingParamsBuilder.a((ImGearPage) page, new ArrayList()
     {
-      (object) new ColorSpaceDescriptor((ImGearColorSpaceIDs) 2, 8, 0, (object) null)
+      (object) new PixelFormat((ImGearColorSpaceIDs) 2, 8, 0, (object) null)
     }, saveOptions, allocateBuffers);
     return preparedSaveParams;
   }
 
-  public VersionedRasterCodec() => this.p();
+  public VersionedRasterCodec() => this.RegisterFormat();
 
-  public override ImGearRasterPage CreatePage(FormatHeaderBase formatHeader)
+  public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
   {
     VersionedHeader header = (VersionedHeader) formatHeader;
     ImGearRasterPage page = (ImGearRasterPage) null;
@@ -35,11 +35,11 @@ internal partial class VersionedRasterCodec : RasterFormatBase
     int[] her = new int[1]{ 1 };
     page = new ImGearRasterPage(header.a.Width, header.a.Height, new ImGearColorSpace((ImGearColorSpaceIDs) 2), her, false);
     page.DIB.ImageResolution = (IImGearResolution) imGearResolution;
-    page.Metadata.Child = (ImGearMetadataNode) ((FormatHeaderBase) header).a();
+    page.Metadata.Child = (ImGearMetadataNode) ((FormatInfoBase) header).a();
     return page;
   }
 
-  public override bool CanBeDetected(ImageStream igStream)
+  public override bool CanBeDetected(EndianStream igStream)
   {
     if (!igStream.CheckLength(4L))
       return false;
@@ -49,11 +49,11 @@ internal partial class VersionedRasterCodec : RasterFormatBase
     return key1 == (short) 24900 && key2 == (short) 19822 || key1 == c && key2 == d;
   }
 
-  public override FormatHeaderBase DecodeHeader(
-    ImageStream igStream,
+  public override FormatInfoBase DecodeHeader(
+    EndianStream igStream,
     int PageNum,
     bool ReadMetaData,
-    FormatOptionsBase frmtOptions)
+    Codecs.FormatOptions frmtOptions)
   {
     int checksum;
     short[] padding = new short[3];
@@ -97,38 +97,38 @@ internal partial class VersionedRasterCodec : RasterFormatBase
         unHdr.a.Version = 2;
       if (ReadMetaData)
       {
-        ((FormatHeaderBase) unHdr).a(new ImGearMetadataTree((ImGearMetadataFormats) 9, 9));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1800, (object) unHdr.a.Key1, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1801, (object) unHdr.a.Key2, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1802, (object) unHdr.a.Width, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1803, (object) unHdr.a.Height, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1804, (object) unHdr.a.XARBitmap, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1805, (object) unHdr.a.YARBitmap, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1806, (object) unHdr.a.XARPrinter, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1807, (object) unHdr.a.YARPrinter, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1808, (object) unHdr.a.PrinterWidth, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1809, (object) unHdr.a.PrinterHeight, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1810, (object) unHdr.a.XAspectCorr, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1811, (object) unHdr.a.YAspectCorr, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1812, (object) unHdr.a.Checksum, (ImGearNativeDataTypes) 6, false));
-        ((FormatHeaderBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1813, (object) unHdr.a.Padding, (ImGearNativeDataTypes) 3, false));
+        ((FormatInfoBase) unHdr).a(new ImGearMetadataTree((ImGearMetadataFormats) 9, 9));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1800, (object) unHdr.a.Key1, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1801, (object) unHdr.a.Key2, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1802, (object) unHdr.a.Width, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1803, (object) unHdr.a.Height, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1804, (object) unHdr.a.XARBitmap, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1805, (object) unHdr.a.YARBitmap, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1806, (object) unHdr.a.XARPrinter, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1807, (object) unHdr.a.YARPrinter, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1808, (object) unHdr.a.PrinterWidth, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1809, (object) unHdr.a.PrinterHeight, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1810, (object) unHdr.a.XAspectCorr, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1811, (object) unHdr.a.YAspectCorr, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1812, (object) unHdr.a.Checksum, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1813, (object) unHdr.a.Padding, (ImGearNativeDataTypes) 3, false));
       }
     }
-    return (FormatHeaderBase) unHdr;
+    return (FormatInfoBase) unHdr;
   }
 
-  public override FormatOptionsBase GetOptions() => (FormatOptionsBase) null;
+  public override Codecs.FormatOptions GetOptions() => (Codecs.FormatOptions) null;
 
-  public override int GetPageCount(ImageStream Stream, FormatOptionsBase FrmtOptions) => 1;
+  public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions) => 1;
 
   public override void WritePage(
     ImGearRasterPage page,
-    ImageStream Stream,
+    EndianStream Stream,
     int PageNum,
     ImGearCompressions Compression,
     ImGearSavingModes SaveMode,
     ImGearSaveOptions saveOptions,
-    FormatOptionsBase frmtOptions)
+    Codecs.FormatOptions frmtOptions)
   {
   }
 
@@ -170,7 +170,7 @@ internal partial class VersionedRasterCodec : RasterFormatBase
     return result;
   }
 
-  public override void DecodePixels(ImGearRasterPage igPage, ImageStream igStream, FormatHeaderBase UniHdr)
+  public override void DecodePixels(ImGearRasterPage igPage, EndianStream igStream, FormatInfoBase UniHdr)
   {
     VersionedHeader header = (VersionedHeader) UniHdr;
     int height = header.a.Height > (short) 0 ? (int) header.a.Height : 0;
@@ -204,7 +204,7 @@ internal partial class VersionedRasterCodec : RasterFormatBase
     }
   }
 
-  private partial class VersionedHeader : FormatHeaderBase
+  private partial class VersionedHeader : FormatInfoBase
   {
     public override ImGearCompressions CommonCompression
     {
@@ -225,7 +225,7 @@ internal partial class VersionedRasterCodec : RasterFormatBase
     }
   }
 
-  private class VersionedFormatOptions : FormatOptionsBase
+  private class VersionedFormatOptions : Codecs.FormatOptions
   {
   }
 }

@@ -5,8 +5,8 @@ namespace ImageFormats
 	using System;
 	using System.Drawing;
 
-	using b;
-	using c;
+	using App.Metadata;
+	using Codecs;
 	using ImageGear.Core;
 	using ImageGear.Formats;
 
@@ -14,15 +14,15 @@ namespace ImageFormats
 	{
 		#region Public members
 
-		private class WbmpHeader : FormatHeader
+		private partial class WbmpHeader : FormatInfoBase
 		{
 			#region Public members
 
 			#region ReadFrom & WriteTo functions
 			// Reads the image description header from a stream.
-			public void ReadFrom(ImageStream stream)
+			public void ReadFrom(EndianStream stream)
 			{
-				stream.SetByteOrder(IGByteOrder.BigEndian);
+				stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 				TypeField = stream.ReadByte();			  // Image Type
 				FixedHeader = stream.ReadByte();		   // Fixed Header Field
@@ -38,15 +38,15 @@ namespace ImageFormats
 			}
 
 			// Writes ImageDescriptor to a stream
-			public void WriteTo(ImageStream stream)
+			public void WriteTo(EndianStream stream)
 			{
-				stream.WriteByte((byte)TypeField);
-				stream.WriteByte((byte)FixedHeader);
+				stream.WriteByteValue((byte)TypeField);
+				stream.WriteByteValue((byte)FixedHeader);
 				parseMBI(stream, IGWidth);
 				parseMBI(stream, IGHeight);
 			}
 
-			private void parseMBI(ImageStream stream, uint mbival)
+			private void parseMBI(EndianStream stream, uint mbival)
 			{
 				if (mbival != 0)
 				{
@@ -65,7 +65,7 @@ namespace ImageFormats
 							mv |= 0x80; // Set leftmost bit high if we are not dealing with 
 						// the last 7bit field....
 						bv = (byte)mv;
-						stream.WriteByte(bv);
+						stream.WriteByteValue(bv);
 					}
 				}
 			}
@@ -80,7 +80,7 @@ namespace ImageFormats
 			}
 		}
 
-		private class WbmpFormatOptions : FormatOptions
+		private class WbmpFormatOptions : Codecs.FormatOptions
 		{
 		}
 
@@ -92,13 +92,13 @@ namespace ImageFormats
 			RegisterPlugIn();
 		}
 
-		public override ImGearRasterPage CreatePage(FormatHeader formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			WbmpHeader wbmpuhdr = (WbmpHeader)formatHeader;
 
 			if (wbmpuhdr.IGWidth > int.MaxValue || wbmpuhdr.IGHeight > int.MaxValue)
 				ImGearException.ThrowError(
-					ImGearErrorCodes.CP_ReadFailed,
+					ImGearErrorCodes.CANT_READ_PIXELS,
 					"WBMP image dimensions are out of range.",
 					(int)ImGearFormats.WBMP, 0);
 
@@ -113,12 +113,12 @@ namespace ImageFormats
 			resolution.XNumerator = resolution.YNumerator = 3780;
 			resolution.XDenominator = resolution.YDenominator = 1;
 			igPage.DIB.ImageResolution = resolution;
-			igPage.Metadata.Child = wbmpuhdr.GetMetadataTree();
+			igPage.Metadata.Child = wbmpuhdr.Metadata;
 
 			return igPage;
 		}
 
-		private static uint ParseMBI(ImageStream stream)
+		private static uint ParseMBI(EndianStream stream)
 		{
 			uint mVal = 0;
 			byte currByte = 0;
@@ -140,15 +140,15 @@ namespace ImageFormats
 		}
 
 		// Checks whether the stream holds a WBMP image
-		public override bool CanBeDetected(ImageStream igStream)
+		public override bool CanBeDetected(EndianStream igStream)
 		{
 			if (igStream.Length <= 2)
 				return false;
 
 			bool isWBMP = false;
 
-			igStream.SetByteOrder(IGByteOrder.BigEndian);
-			igStream.Seek(2, IGSeekOrigin.Begin);
+			igStream.ByteOrder = IGByteOrder.BIG_ENDIAN;
+			igStream.Seek(2, IGSeekOrigin.BEGIN);
 
 			uint mVal = ParseMBI(igStream);
 			uint nVal = ParseMBI(igStream);
@@ -163,29 +163,29 @@ namespace ImageFormats
 			return isWBMP;
 		}
 
-		public override FormatHeader DecodeHeader(ImageStream stream, int PageNum, bool ReadMetaData, FormatOptions frmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			WbmpHeader hdr = new WbmpHeader();
 			hdr.ReadFrom(stream);
 			if (ReadMetaData == true)
 			{
-				hdr.CreateMetadataTree(new ImGearMetadataTree(ImGearMetadataFormats.WBMP, (int)ImGearFormats.WBMP));
+				hdr.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearWBMP, (int)ImGearFormats.WBMP);
 			}
 
 			return hdr;
 		}
 
-		public override FormatOptions GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			return null;
 		}
 
-		public override int GetPageCount(ImageStream Stream, FormatOptions FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 		{
 			return 1;
 		}
 
-		private void WritePageHeader(ImGearRasterPage pageImage, ImageStream stream)
+		private void WritePageHeader(ImGearRasterPage pageImage, EndianStream stream)
 		{
 			WbmpHeader wbmpuhdr = new WbmpHeader();
 			wbmpuhdr.TypeField = 0;
@@ -196,14 +196,14 @@ namespace ImageFormats
 			wbmpuhdr.WriteTo(stream);
 		}
 
-		public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum, ImGearCompressions compression,
-			ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions)
+		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression,
+			ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
-			using (SavingParams igCSpaceStuffs = PrepareSavingParams(page, frmtOptions, compression, saveOptions))
+			using (ConversionResult igCSpaceStuffs = GetSavingParams(page, frmtOptions, compression, saveOptions))
 			{
 				if (igCSpaceStuffs == null)
 					ImGearException.ThrowError(
-						ImGearErrorCodes.BadIncompatiableFormatAndOptions,
+						ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE,
 						"The image is incompatible with the output format and/or compression.",
 						(int)ImGearFormats.WBMP, (int)compression);
 
@@ -212,29 +212,29 @@ namespace ImageFormats
 			}
 		}
 
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			ArrayList formatcs = new ArrayList();
-			formatcs.Add(new ColorSpaceDescriptor(
+			formatcs.Add(new PixelFormat(
 				ImGearColorSpaceIDs.I, 1, 0, null));
 
-			SavingParams igCSpaceSavingStuffs = (SavingParams)SavingParamsBuilder.PrepareSavingParams(
+			ConversionResult igCSpaceSavingStuffs = (ConversionResult)RasterConversion.PrepareForSave(
 				page, formatcs, saveOptions, allocateBuffers);
 
 			return igCSpaceSavingStuffs;
 		}
 
-		public override void DecodePixels(ImGearRasterPage igPage, ImageStream stream,  FormatHeader UniHdr)
+		public override void DecodePixels(ImGearRasterPage igPage, EndianStream stream,  FormatInfoBase UniHdr)
 		{
 			WbmpHeader wbmpuhdr = (WbmpHeader)UniHdr;
 
 			#region Prepare variables for reading image bytes
-			BilevelDib dib = (BilevelDib)igPage.DIB;
+			RunLengthDib dib = (RunLengthDib)igPage.DIB;
 
 			int bytesPerRow = (int)((wbmpuhdr.IGWidth + 31 & -32) >> 3);
 			byte[] tmpRead = new byte[bytesPerRow];
 
-			int[] decoded_row = BitLineConverter.GetDecodedRowBuffer(dib.Width);
+			int[] decoded_row = PixelStorage.CreateRowBuffer(dib.Width);
 
 			// Calculate how many columns of bytes a row in the WBMP's image raster has (width % 8 != 0 ? width /8 +1 
 			//                                                                            : width / 8)
@@ -250,20 +250,20 @@ namespace ImageFormats
 					// Get all bytes for a row
 					stream.Read(tmpRead, 0, unsignedColumnCount);
 					// Parse row
-					BitLineConverter.DecodeBitonal(tmpRead, 0, decoded_row, dib.Width);
+					PixelStorage.a(tmpRead, 0, decoded_row, dib.Width);
 					// Store row
-					dib.Rows[currRow] = BitLineConverter.GetPixels(decoded_row);
+					dib.RowRuns[currRow] = PixelStorage.CompactRow(decoded_row);
 				}
 			}
 			catch (System.IO.EndOfStreamException)
 			{
-				ImGearWarning.Warn(
-					ImGearErrorCodes.CP_ReadFailed,
+				ImGearWarning.Warning(
+					ImGearErrorCodes.CANT_READ_PIXELS,
 					"WBMP file pixel data read failed.");
 			}
 			finally
 			{
-				stream.Seek(0, IGSeekOrigin.Begin);
+				stream.Seek(0, IGSeekOrigin.BEGIN);
 			}
 		}
 

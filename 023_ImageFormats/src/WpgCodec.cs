@@ -4,27 +4,27 @@ using ImageGear.Formats;
 
 namespace ImageFormats
 {
-  internal partial class WpgCodec : c.RasterFormatBase
+  internal partial class WpgCodec : RasterFormatBase
   {
-    public override c.SavingParams PrepareSavingParams(
+    public override ConversionResult PrepareSavingParams(
       ImGearRasterPage page,
-      c.FormatOptions frmtOptions,
+      Codecs.FormatOptions frmtOptions,
       ImGearCompressions compression,
       ImGearSaveOptions saveOptions,
       bool allocateBuffers)
     {
-      c.SavingParams savingParams = (c.SavingParams) null;
+      ConversionResult savingParams = (ConversionResult) null;
       return savingParams;
     }
 
     public WpgCodec()
     {
-      this.p();
+      this.RegisterFormat();
       this.InitializeCodec();
     }
 
     public override ImGearRasterPage CreatePage(
-      c.FormatHeader formatHeader)
+      FormatInfoBase formatHeader)
     {
       ImGearRasterPage igPage = (ImGearRasterPage) null;
       WpgCodec.WpgHeader wpgHeader = (WpgCodec.WpgHeader) formatHeader;
@@ -36,11 +36,11 @@ namespace ImageFormats
       igResolution.YNumerator = (int) wpgHeader.e;
       igResolution.XDenominator = igResolution.YDenominator = 1;
       igPage.DIB.ImageResolution = (IImGearResolution) igResolution;
-      igPage.Metadata.Child = (ImGearMetadataNode) ((c.FormatHeader) wpgHeader).a();
+      igPage.Metadata.Child = (ImGearMetadataNode) ((FormatInfoBase) wpgHeader).a();
       return igPage;
     }
 
-    public override bool CanBeDetected(b.ImageStream igStream)
+    public override bool CanBeDetected(EndianStream igStream)
     {
       bool detected = false;
       byte[] signature = new byte[10];
@@ -53,39 +53,39 @@ namespace ImageFormats
       return detected;
     }
 
-    public override c.FormatHeader DecodeHeader(
-      b.ImageStream stream,
+    public override FormatInfoBase DecodeHeader(
+      EndianStream stream,
       int PageNum,
       bool ReadMetaData,
-      c.FormatOptions frmtOptions)
+      Codecs.FormatOptions frmtOptions)
     {
       WpgCodec.WpgHeader wpgHeader = new WpgCodec.WpgHeader();
       wpgHeader.ReadFileRecords(stream);
       if (ReadMetaData)
-        ((c.FormatHeader) wpgHeader).a(new ImGearMetadataTree(ImGearMetadataFormats.FMT_WPG, 39));
-      return (c.FormatHeader) wpgHeader;
+        ((FormatInfoBase) wpgHeader).a(new ImGearMetadataTree(ImGearMetadataFormats.ImGearWPG, 39));
+      return (FormatInfoBase) wpgHeader;
     }
 
-    public override c.FormatOptions GetOptions()
+    public override Codecs.FormatOptions GetOptions()
     {
-      return (c.FormatOptions) null;
+      return (Codecs.FormatOptions) null;
     }
 
-    public override int GetPageCount(b.ImageStream Stream, c.FormatOptions FrmtOptions) => 1;
+    public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions) => 1;
 
     public override void WritePage(
       ImGearRasterPage page,
-      b.ImageStream stream,
+      EndianStream stream,
       int pageNum,
       ImGearCompressions compression,
       ImGearSavingModes saveMode,
       ImGearSaveOptions saveOptions,
-      c.FormatOptions frmtOptions)
+      Codecs.FormatOptions frmtOptions)
     {
-      using (c.SavingParams savingParams = base.a(page, frmtOptions, compression, saveOptions))
+      using (ConversionResult savingParams = base.a(page, frmtOptions, compression, saveOptions))
       {
         if (savingParams == null)
-          ImGearException.ThrowError(ImGearErrorCodes.BAD_COMPRESSION, "The image is incompatible with the output format and/or compression.", (object) 39, (object) (int) compression);
+          ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", (object) 39, (object) (int) compression);
       }
     }
 
@@ -101,7 +101,7 @@ namespace ImageFormats
       return rowLength;
     }
 
-    private void DecodeBilevelRows(b.ImageStream stream, b.BilevelDib dib, WpgCodec.WpgHeader header)
+    private void DecodeBilevelRows(EndianStream stream, RunLengthDib dib, WpgCodec.WpgHeader header)
     {
       int length = this.GetRowLength(header);
       ByteRunDecoder decoder = new ByteRunDecoder();
@@ -130,7 +130,7 @@ namespace ImageFormats
       }
     }
 
-    private void Decode4BitRows(b.ImageStream stream, b.RasterDib dib, WpgCodec.WpgHeader header)
+    private void Decode4BitRows(EndianStream stream, ArrayDIB dib, WpgCodec.WpgHeader header)
     {
       int length = this.GetRowLength(header);
       ImGearArrayRef previousRow;
@@ -145,7 +145,7 @@ namespace ImageFormats
         if (RunLength > 0)
         {
           if (row == 0)
-            ImGearException.ThrowError(ImGearErrorCodes.BAD_IMAGE_FORMAT, "Row repeat found before the first row.");
+            ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Row repeat found before the first row.");
           while (row < header.b && RunLength > 0)
           {
             --RunLength;
@@ -164,7 +164,7 @@ namespace ImageFormats
       }
     }
 
-    private void Decode8BitRows(b.ImageStream stream, b.RasterDib dib, WpgCodec.WpgHeader header)
+    private void Decode8BitRows(EndianStream stream, ArrayDIB dib, WpgCodec.WpgHeader header)
     {
       int length = this.GetRowLength(header);
       ByteRunDecoder decoder = new ByteRunDecoder();
@@ -179,7 +179,7 @@ namespace ImageFormats
         if (RunLength > 0)
         {
           if (row == 0)
-            ImGearException.ThrowError(ImGearErrorCodes.BAD_IMAGE_FORMAT, "Row repeat found before the first row.");
+            ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Row repeat found before the first row.");
           while (row < header.b && RunLength > 0)
           {
             --RunLength;
@@ -196,11 +196,11 @@ namespace ImageFormats
 
     public override void DecodePixels(
       ImGearRasterPage igPage,
-      b.ImageStream stream,
-      c.FormatHeader UniHdr)
+      EndianStream stream,
+      FormatInfoBase UniHdr)
     {
       WpgCodec.WpgHeader header = (WpgCodec.WpgHeader) UniHdr;
-      stream.Seek((long) header.fs, IGSeekOrigin.Begin);
+      stream.Seek((long) header.fs, IGSeekOrigin.BEGIN);
       if (header.f == 1)
         header.ReadBitmapHeader(stream);
       else
@@ -208,22 +208,22 @@ namespace ImageFormats
       switch (igPage.DIB.ChannelDepths[0])
       {
         case 1:
-          this.DecodeBilevelRows(stream, (b.BilevelDib) igPage.DIB, header);
+          this.DecodeBilevelRows(stream, (RunLengthDib) igPage.DIB, header);
           break;
         case 4:
-          this.Decode4BitRows(stream, (b.RasterDib) igPage.DIB, header);
+          this.Decode4BitRows(stream, (ArrayDIB) igPage.DIB, header);
           break;
         case 8:
-          this.Decode8BitRows(stream, (b.RasterDib) igPage.DIB, header);
+          this.Decode8BitRows(stream, (ArrayDIB) igPage.DIB, header);
           break;
       }
     }
 
-    private partial class WpgHeader : c.FormatHeader
+    private partial class WpgHeader : FormatInfoBase
     {
       public WpgHeader() => this.fl.fileid = new byte[4];
 
-      public void ReadBitmapHeader(b.ImageStream g)
+      public void ReadBitmapHeader(EndianStream g)
       {
         this.fn.width = (ushort) g.a();
         this.fn.height = (ushort) g.a();
@@ -232,7 +232,7 @@ namespace ImageFormats
         this.fn.vres = (ushort) g.a();
       }
 
-      public void ReadExtendedHeader(b.ImageStream g)
+      public void ReadExtendedHeader(EndianStream g)
       {
         this.fo.angle = (ushort) g.a();
         this.fo.x1 = (ushort) g.a();
@@ -246,9 +246,9 @@ namespace ImageFormats
         this.fo.vres = (ushort) g.a();
       }
 
-      public void ReadFileRecords(b.ImageStream g)
+      public void ReadFileRecords(EndianStream g)
       {
-        g.a(IGByteOrder.IG_BYTE_ORDER_MOT);
+        g.a(IGByteOrder.BIG_ENDIAN);
         this.fl.fileid = g.c(this.fl.fileid.Length);
         this.fl.start = (uint) g.b9();
         this.fl.product = g.ReadByte();
@@ -299,7 +299,7 @@ namespace ImageFormats
                 recordLength = (uint) (((int) wpgRecord.length3 & (int) sbyte.MaxValue) << 24) + ((uint) wpgRecord.length2 << 16) + ((uint) wpgRecord.length5 << 8) + (uint) wpgRecord.length4;
                 break;
             }
-            g.Seek(position, IGSeekOrigin.Begin);
+            g.Seek(position, IGSeekOrigin.BEGIN);
             switch (wpgRecord.type)
             {
               case 11:
@@ -347,11 +347,11 @@ namespace ImageFormats
               break;
           }
           position += (long) recordLength;
-          g.Seek(position, IGSeekOrigin.Begin);
+          g.Seek(position, IGSeekOrigin.BEGIN);
         }
         if (this.f == (byte) 0 || this.fq == (byte) 0 || this.fp == 0U || (int) this.b == 0)
         {
-          ImGearException.ThrowError(ImGearErrorCodes.BAD_IMAGE_FORMAT, "Image type or depth or width or height is 0.");
+          ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Image type or depth or width or height is 0.");
         }
         else
         {
@@ -390,7 +390,7 @@ namespace ImageFormats
       public override ImGearCompressions CommonCompression => ImGearCompressions.WPG;
     }
 
-    private class WpgOptions : c.FormatOptions
+    private class WpgOptions : Codecs.FormatOptions
     {
     }
   }

@@ -8,17 +8,17 @@ namespace ImageFormats
 {
     internal partial class XbmFormat : RasterFormatBase
     {
-        public partial class XbmHeader : FormatHeader
+        public partial class XbmHeader : FormatInfoBase
         {
             public XbmHeader()
             {
                 Resolution = new ImGearResolution();
-                Resolution.Units = ImGearResolutionUnits.DotsPerInch;
+                Resolution.Units = ImGearResolutionUnits.INCHES;
                 Resolution.XNumerator = Resolution.YNumerator = 300;
                 Resolution.XDenominator = Resolution.YDenominator = 1;
             }
 
-            int ReadNumber(ImageStream igStream)
+            int ReadNumber(EndianStream igStream)
             {
                 int value = 0;
                 byte t;
@@ -43,7 +43,7 @@ namespace ImageFormats
                 return value;
             }
 
-            int ReadDefine(ImageStream igStream, string MarkerStr)
+            int ReadDefine(EndianStream igStream, string MarkerStr)
             {
                 int value = 0;
                 if (XbmFormat.FindMarker(igStream, MarkerStr, 0) == true)
@@ -52,14 +52,14 @@ namespace ImageFormats
                 return value;
             }
 
-            public void Read(ImageStream stream)
+            public void Read(EndianStream stream)
             {
                 this.Width = ReadDefine(stream, "width");
                 this.Height = ReadDefine(stream, XbmFormat.heightStr);
 
                 if (this.Height <= 0 || this.Width <= 0)
                 {
-                    ImGearException.ThrowError(ImGearErrorCodes.NoMoreData, "Image height or width is not greater than 0.");
+                    ImGearException.ThrowError(ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "Image height or width is not greater than 0.");
                 }
 
                 XbmFormat.FindMarker(stream, XbmFormat.markerStr, 0);
@@ -67,7 +67,7 @@ namespace ImageFormats
                 if (XbmFormat.FindMarker(stream, XbmFormat.constShort, XbmFormat.constShort.Length + SAFE_LENGTH_AFTER_MARKER))
                     shortEndPos = (ulong)stream.Position;
 
-                stream.Seek((long)shortEndPos, IGSeekOrigin.Begin);
+                stream.Seek((long)shortEndPos, IGSeekOrigin.BEGIN);
 
                 if (XbmFormat.FindMarker(stream, XbmFormat.constShortSigned, XbmFormat.constShortSigned.Length + SAFE_LENGTH_AFTER_MARKER) == true)
                 {
@@ -75,28 +75,28 @@ namespace ImageFormats
                 }
                 else
                 {
-                    stream.Seek((long)shortEndPos, IGSeekOrigin.Begin);
+                    stream.Seek((long)shortEndPos, IGSeekOrigin.BEGIN);
                     if (XbmFormat.FindMarker(stream, XbmFormat.constChar, XbmFormat.constChar.Length + SAFE_LENGTH_AFTER_MARKER) == true)
                     {
                         this.Format = XBM_Formats.Char;
                     }
                 }
 
-                this.SetPalette(new ImGearRGBQuad[2]);                   // declare a 2entries palette
-                this.GetPalette()[0].Red = this.GetPalette()[0].Green = this.GetPalette()[0].Blue = 255;
-                this.GetPalette()[1].Red = this.GetPalette()[1].Green = this.GetPalette()[1].Blue = 0;
+                this.Palette = new ImGearRGBQuad[2];                   // declare a 2entries palette
+                this.Palette[0].Red = this.Palette[0].Green = this.Palette[0].Blue = 255;
+                this.Palette[1].Red = this.Palette[1].Green = this.Palette[1].Blue = 0;
             }
 
             public override ImGearCompressions CommonCompression
             {
                 get
                 {
-                    return ImGearCompressions.None;
+                    return ImGearCompressions.NONE;
                 }
             }
         }
 
-        public class XbmSaveOptions : FormatOptions
+        public class XbmSaveOptions : Codecs.FormatOptions
         {
             public XbmSaveOptions()
             {
@@ -114,7 +114,7 @@ namespace ImageFormats
             this.Initialize();
         }
 
-        public static bool FindMarker(ImageStream igStream, string MarkerStr, int untilPos)
+        public static bool FindMarker(EndianStream igStream, string MarkerStr, int untilPos)
         {
             bool FoundMarker = false;
             byte[] buffer = new byte[MarkerStr.Length];
@@ -134,7 +134,7 @@ namespace ImageFormats
 
                 buffer[buffer.Length - 1] = igStream.ReadByte();
 
-                str = AsciiConverter.BytesToString(MarkerStr.Length, buffer, 0);
+                str = TextCodec.GetDefaultString(MarkerStr.Length, buffer, 0);
                 if (str.CompareTo(MarkerStr) == 0)
                     FoundMarker = true;
 
@@ -149,60 +149,60 @@ namespace ImageFormats
 
             if (igStream.Position == igStream.Length - 1)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.NoMoreData, "Cant find marker in the header");
+                ImGearException.ThrowError(ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "Cant find marker in the header");
             }
 
             return FoundMarker;
         }
 
-        public override FormatOptions GetOptions()
+        public override Codecs.FormatOptions GetOptions()
         {
             XbmSaveOptions opt = new XbmSaveOptions();
             return opt;
         }
 
-        public override int GetPageCount(ImageStream Stream, FormatOptions FrmtOptions)
+        public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
         {
             return 1;
         }
 
-        public override SavingParams PrepareSavingParams(ImGearRasterPage page, FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+        public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
             XbmSaveOptions xbmOptions = (XbmSaveOptions)frmtOptions;
 
             ArrayList saveObjectParams = new ArrayList();
-            saveObjectParams.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.OneBit, 1, 0, null));
-            return SavingParamsBuilder.Build(page, saveObjectParams, saveOptions, allocateBuffers);
+            saveObjectParams.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
+            return RasterConversion.PrepareForSave(page, saveObjectParams, saveOptions, allocateBuffers);
         }
 
-        void WriteString(ImageStream igStream, string str)
+        void WriteString(EndianStream igStream, string str)
         {
-            byte[] buffer = AsciiConverter.StringToBytes(str);
-            igStream.Write(buffer);
+            byte[] buffer = TextCodec.GetDefaultBytes(str);
+            igStream.WriteBytes(buffer);
         }
 
-        void WriteHeader(ImGearRasterPage Page, ImageStream igStream)
+        void WriteHeader(ImGearRasterPage Page, EndianStream igStream)
         {
             byte[] wordBytes;
 
             string widthStr = "#define Xbitmap_width ";
             WriteString(igStream, widthStr);
-            wordBytes = AsciiConverter.IntToBytes(Page.DIB.Width);
-            igStream.Write(wordBytes);
-            igStream.Write(big);
+            wordBytes = TextCodec.GetIntBytes(Page.DIB.Width);
+            igStream.WriteBytes(wordBytes);
+            igStream.WriteBytes(big);
 
             string heightStr = "#define Xbitmap_height ";
             WriteString(igStream, heightStr);
-            wordBytes = AsciiConverter.IntToBytes(Page.DIB.Height);
-            igStream.Write(wordBytes);
-            igStream.Write(big);
+            wordBytes = TextCodec.GetIntBytes(Page.DIB.Height);
+            igStream.WriteBytes(wordBytes);
+            igStream.WriteBytes(big);
 
             string openBracketStr = "static unsigned char Xbitmap_bits[] = {";
             WriteString(igStream, openBracketStr);
-            igStream.Write(big);
+            igStream.WriteBytes(big);
         }
 
-        void WriteHexByte(ImageStream igStream, byte b)
+        void WriteHexByte(EndianStream igStream, byte b)
         {
             int i;
             byte inv = 255;
@@ -224,18 +224,18 @@ namespace ImageFormats
             else
                 Low = (byte)('a' + Low - 10);
 
-            igStream.WriteByte(High);
-            igStream.WriteByte(Low);
+            igStream.WriteByteValue(High);
+            igStream.WriteByteValue(Low);
         }
 
-        void WriteByteItem(ImageStream igStream, byte val)
+        void WriteByteItem(EndianStream igStream, byte val)
         {
             this.WriteString(igStream, hex);
             this.WriteHexByte(igStream, val);
             this.WriteString(igStream, ",");
         }
 
-        void WriteRow(ImageStream igStream, byte[] bytes, int bytCntInRow, ref int byteItteration)
+        void WriteRow(EndianStream igStream, byte[] bytes, int bytCntInRow, ref int byteItteration)
         {
             int j = 0;
             while (j < bytCntInRow)
@@ -243,28 +243,28 @@ namespace ImageFormats
                 if (byteItteration == 0)
                 {
                     byte b = 32;    // space
-                    igStream.WriteByte(b);
+                    igStream.WriteByteValue(b);
                 }
                 WriteByteItem(igStream, bytes[j]);
                 if (byteItteration == 16)
                 {
                     byteItteration = 0;
-                    igStream.Write(big);
+                    igStream.WriteBytes(big);
                 }
                 j++;
                 byteItteration++;
             }
         }
 
-        public override void WritePage(ImGearRasterPage Page, ImageStream Stream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, FormatOptions frmtOptions)
+        public override void WritePage(ImGearRasterPage Page, EndianStream Stream, int PageNum, ImGearCompressions Compression, ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
         {
             ImGearDIB dib = Page.DIB;
             XbmSaveOptions options = (XbmSaveOptions)frmtOptions;
 
-            using (SavingParams objparams = base.GetSavingParams(Page, frmtOptions, Compression, saveOptions))
+            using (ConversionResult objparams = base.GetSavingParams(Page, frmtOptions, Compression, saveOptions))
             {
                 if (objparams == null)
-                    ImGearException.ThrowError(ImGearErrorCodes.UnsupportedConversion, "The image is incompatible with the output format and/or compression.",
+                    ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.",
                             43, (int)Compression);
 
                 XbmFormat.XbmHeader pUniHeader = new XbmFormat.XbmHeader();
@@ -272,13 +272,13 @@ namespace ImageFormats
                 WriteHeader(Page, Stream);
                 WritePixels(Page, Stream, options, objparams, pUniHeader);
 
-                Stream.Seek(-1, IGSeekOrigin.Current); // wash out last ","
+                Stream.Seek(-1, IGSeekOrigin.CURRENT); // wash out last ","
                 WriteString(Stream, "};");
-                Stream.Write(big);
+                Stream.WriteBytes(big);
             }
         }
 
-        public override ImGearRasterPage CreatePage(FormatHeader formatHeader)
+        public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
         {
             XbmHeader UniHeader = (XbmHeader)formatHeader;
             ImGearRasterPage Page = null;
@@ -286,19 +286,19 @@ namespace ImageFormats
 
             output_colors = new int[] { 1 };
             Page = new ImGearRasterPage(UniHeader.Width, UniHeader.Height, 
-                new ImGearColorSpace(ImGearColorSpaceIDs.OneBit), output_colors, false);
+                new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), output_colors, false);
             Page.DIB.ImageResolution = UniHeader.Resolution;
-            Page.Metadata.Child = (ImGearMetadataNode)UniHeader.GetMetadata();
+            Page.Metadata.Child = (ImGearMetadataNode)UniHeader.Metadata;
 
             return Page;
         }
 
-        public override bool CanBeDetected(ImageStream igStream)
+        public override bool CanBeDetected(EndianStream igStream)
         {
             bool bRetVal = false;
             int length = 50;
             byte[] buffer = new byte[length];              // minimum length of file
-            ByteArrayUtil.Fill(buffer, 0);
+            Array.Clear(buffer, 0, buffer.Length);
 
             if (igStream.Length > length)
             {
@@ -322,15 +322,15 @@ namespace ImageFormats
             return bRetVal;
         }
 
-        public override FormatHeader DecodeHeader(ImageStream igStream, int PageNum, bool ReadMetaData, FormatOptions frmtOptions)
+        public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
         {
             XbmHeader UniHeader = new XbmHeader();
             UniHeader.Read(igStream);
 
             if (ReadMetaData == true)
             {
-                UniHeader.SetMetadata(new ImGearMetadataTree(
-                    ImGearMetadataFormats.Unknown, (int)ImGearMetadataFormats.Unknown));
+                UniHeader.Metadata = new ImGearMetadataTree(
+                    ImGearMetadataFormats.ImGearXBM, (int)ImGearMetadataFormats.ImGearXBM);
             }
 
             return UniHeader;
@@ -341,7 +341,7 @@ namespace ImageFormats
             return (((w * h + ROW_LENGTH_BITS) & (~ROW_LENGTH_BITS)) >> 3);
         }
 
-        byte ReadHexByte(ImageStream igStream)
+        byte ReadHexByte(EndianStream igStream)
         {
             byte b = 0;
             byte b1 = igStream.ReadByte();
@@ -355,7 +355,7 @@ namespace ImageFormats
             return b;
         }
 
-        void ReadRow(ImageStream igStream, int bytLen, XbmHeader xbmUniHdr, byte[] bytes)
+        void ReadRow(EndianStream igStream, int bytLen, XbmHeader xbmUniHdr, byte[] bytes)
         {
             int curByt = 0;
             int limit = Math.Min(bytLen, bytes.Length);
@@ -375,10 +375,10 @@ namespace ImageFormats
             }
         }
 
-        public override void DecodePixels(ImGearRasterPage igPage, ImageStream igStream, FormatHeader UniHdr)
+        public override void DecodePixels(ImGearRasterPage igPage, EndianStream igStream, FormatInfoBase UniHdr)
         {
             XbmHeader xbmUniHdr = (XbmHeader)UniHdr;
-            BilevelDib dib = (BilevelDib)igPage.DIB;
+            RunLengthDib dib = (RunLengthDib)igPage.DIB;
             int byt;
             if (dib.Width % 8 == 0)
                 byt = dib.Width / 8;
@@ -388,25 +388,25 @@ namespace ImageFormats
             int prgByt = GetRowBytes(dib.Width, 1);
             byte[] prg = new byte[prgByt];
 
-            int[] colors = BitLineConverter.AllocateByte2BitRow(dib.Width);
+            int[] colors = PixelStorage.CreateRowBuffer(dib.Width);
 
             try
             {
                 for (int row = 0; row < dib.Height; row++)
                 {
                     this.ReadRow(igStream, byt, xbmUniHdr, prg);
-                    BitLineConverter.PrepackBinaryRow(prg, 0, colors, dib.Width);
+                    PixelStorage.a(prg, 0, colors, dib.Width);
 
-                    dib.RowData[row] = BitLineConverter.AllocRow(colors);
+                    dib.RowRuns[row] = PixelStorage.CompactRow(colors);
                 }
             }
             catch (EndOfStreamException cEOSe)
             {
-                ImGearWarning.ThrowWarning(ImGearErrorCodes.ErrorInReading, "XBM file pixel data read failed.");
+                ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "XBM file pixel data read failed.");
             }
             finally
             {
-                igStream.Seek(0, IGSeekOrigin.Begin);
+                igStream.Seek(0, IGSeekOrigin.BEGIN);
             }
         }
     }

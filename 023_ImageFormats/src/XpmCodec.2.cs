@@ -3,8 +3,8 @@
 using System;
 using ImageGear.Core;
 using ImageGear.Formats;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 #endregion
 
@@ -33,14 +33,14 @@ namespace ImageFormats
 		/// <summary>
 		/// class for operating XPM image
 		/// </summary>
-		public partial class XpmHeader : IImGearFormatHeader
+		public partial class XpmHeader : FormatInfoBase
 		{
 			public XpmHeader ()
 			{
 				// Resolution defaults to 300 by 300 dots per inch.
 				ColorTableFormat = Color_Formats.UNDEFINED;
 				Resolution = new ImGearResolution();
-				Resolution.Units = ImGearResolutionUnits.Inches;
+				Resolution.Units = ImGearResolutionUnits.INCHES;
 				Resolution.XNumerator = Resolution.YNumerator = 300;
 				Resolution.XDenominator = Resolution.YDenominator = 1;
 			}
@@ -66,7 +66,7 @@ namespace ImageFormats
 			/// Reads the "#define" lines of an image without XPM header
 			/// </summary>
 			/// <param name="stream">Stream with XPM image</param>
-			private void ReadDefines(ImageStream stream)
+			private void ReadDefines(EndianStream stream)
 			{
 				// Reads lines while they contain "#define". A key counts only when it appears past
 				// the directive. Width and height exclude each other on one line, while the color
@@ -116,7 +116,7 @@ namespace ImageFormats
 				for(int i= 0; i < color.Length; i+=2)
 				{
 					if(i + 1 >= color.Length)
-						ImGearException.ThrowError(ImGearErrorCodes.IGR_E_PALETTE, "Color table reading error.");
+						ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "Color table reading error.");
 					switch(color_format(color[i]))
 					{
 						case Color_Formats.GRAY4:
@@ -199,18 +199,18 @@ namespace ImageFormats
 							continue;
 						}
 						case Color_Formats.UNDEFINED:
-							ImGearException.ThrowError(ImGearErrorCodes.IGR_E_PALETTE, "Color table reading error.");
+							ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "Color table reading error.");
 							break;
 					}	
 				}
 			}
 			
-			private void Get_table(ImageStream igStream)
+			private void Get_table(EndianStream igStream)
 			{
 				// Each entry needs at least one byte, so a count above the stream length is
 				// rejected before the array is allocated.
 				if(nColors < 0 || nColors > igStream.Length)
-					ImGearException.ThrowError(ImGearErrorCodes.IGR_E_PALETTE, "Color table reading error.");
+					ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "Color table reading error.");
 				Palettes = new XPM_Color[nColors];  // Creating palette
 
 				// The first color line is read with comment skipping. Later ones are read directly
@@ -228,7 +228,7 @@ namespace ImageFormats
 					char[] ch_s = str.ToCharArray();
 					if ((ch_s[0] != '"') || (ch_s[ch_s.Length-1] != ',') || (ch_s.Length < CharsPerPix + 2))
 					{
-						ImGearException.ThrowError(ImGearErrorCodes.IGR_E_PALETTE, "Color table reading error.");
+						ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "Color table reading error.");
 					}
 
 					Palettes[i].name = GetSubString(str, 1 , (int)CharsPerPix);              // Colors name
@@ -366,7 +366,7 @@ namespace ImageFormats
 			/// function finds the line with header information and reads it to the XpmHeader class elements
 			/// </summary>
 			/// <param name="stream">Stream with XPM image</param>
-			public void Read(ImageStream stream)
+			public void Read(EndianStream stream)
 			{
 				// Seeks to the start, so Read works from any position.
 				stream.Seek(0, IGSeekOrigin.SeekBegin); // go to a file start
@@ -443,32 +443,32 @@ namespace ImageFormats
 				}
 
 				if(Height == 0 || Width == 0)
-					ImGearException.ThrowError(ImGearErrorCodes.IGR_E_PALETTE, "Image height or width is equal to 0.");
+					ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "Image height or width is equal to 0.");
 
 				if(Height < 0 || Width < 0)
-					ImGearException.ThrowError(ImGearErrorCodes.IGR_E_FORMAT, "Image dimensions exceed the image data.");
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Image dimensions exceed the image data.");
 				// Each row needs at least Width * CharsPerPix bytes, so Height may not exceed the
 				// stream length divided by that. Width 100 with 2 characters per pixel in 10000
 				// bytes allows 50 rows. Math.Max avoids dividing by zero when CharsPerPix was
 				// never set, and long keeps the product from overflowing.
 				long rowChars = (long)Width * Math.Max((int)CharsPerPix, 1);
 				if(Height > stream.Length / rowChars)
-					ImGearException.ThrowError(ImGearErrorCodes.IGR_E_FORMAT, "Image dimensions exceed the image data.");
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Image dimensions exceed the image data.");
 
 			}
 
-			#region IImGearFormatHeader Memebers
+			#region FormatInfoBase Memebers
 
 			public override ImGearCompressions CommonCompression
 			{
 				get{ 
-					return ImGearCompressions.None;
+					return ImGearCompressions.NONE;
 				}
 			}
 			#endregion
 		}
 		 
-		public class XpmOptions : IImGearFormatOptions
+		public class XpmOptions : Codecs.FormatOptions
 		{
 			public XpmOptions()
 			{

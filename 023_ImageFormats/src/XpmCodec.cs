@@ -6,8 +6,8 @@ using System.Text;
 
 using ImageGear.Formats;
 using ImageGear.Core;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 #endregion
 
@@ -37,7 +37,7 @@ namespace ImageFormats
 		/// character, and returns that line as the header values line. The loop only ends on such a
 		/// line.
 		/// </summary>
-		private static string GetPixelsString(ImageStream Stream)
+		private static string GetPixelsString(EndianStream Stream)
 		{			
 			// Get string with pixels from the stream according to Xpm Document Type
 			string selStr = get_line_of_symbols(Stream);     //get the first line in file from '"' to the end
@@ -67,7 +67,7 @@ namespace ImageFormats
 		/// </summary>
 		/// <param name="Stream"></param>
 		/// <returns>bytes of current line</returns>
-		private static Byte[] GetPixelsLine(ImageStream Stream)
+		private static Byte[] GetPixelsLine(EndianStream Stream)
 		{
 			// Get string with pixels from the stream according to Xpm Document Type
 			string selStr = get_line_of_symbols(Stream);
@@ -106,7 +106,7 @@ namespace ImageFormats
 		/// </summary>
 		/// <param name="Stream"></param>
 		/// <returns>string with line</returns>
-		private static string get_line_of_symbols(ImageStream Stream)
+		private static string get_line_of_symbols(EndianStream Stream)
 		{
 			// skip comments
 			string line = get_next_line(Stream);
@@ -131,7 +131,7 @@ namespace ImageFormats
 		/// </summary>
 		/// <param name="Stream"></param>
 		/// <returns></returns>
-		private static string get_next_line(ImageStream Stream)
+		private static string get_next_line(EndianStream Stream)
 		{
 			// Reads up to the next LF and returns the text without the LF or a CR just before it,
 			// leaving the stream just past the LF. The loop never reads once Position reaches
@@ -242,7 +242,7 @@ namespace ImageFormats
 		/// <param name="igPage"></param>
 		/// <param name="igStream"></param>
 		/// <param name="UniHdr"></param>
-		public override void DecodePixels(ImGearRasterPage igPage, ImageStream igStream, IImGearFormatHeader UniHdr)
+		public override void DecodePixels(ImGearRasterPage igPage, EndianStream igStream, FormatInfoBase UniHdr)
 		{
 			// Decodes Height rows from where DecodeHeader left the stream, just after the color
 			// table, and hands each row to the Decoder that CreatePage chose.
@@ -289,7 +289,7 @@ namespace ImageFormats
 				{
 					if(next_data[0] != (AsciiConverter.GetBytes('"'.ToString()))[0])
 					{
-						ImGearException.ThrowError(ImGearErrorCodes.IGR_E_FORMAT, "One of first byte in pixel data strings is invalid.");
+						ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "One of first byte in pixel data strings is invalid.");
 					}
 					else shift = 1;
 				}
@@ -299,7 +299,7 @@ namespace ImageFormats
 				// overflowing. Width 100 with two characters per pixel in a quoted row needs 201
 				// bytes.
 				if(next_data.Length < shift + (long)igPage.DIB.Width * block_size)
-					ImGearException.ThrowError(ImGearErrorCodes.IGR_E_FORMAT, "Pixel data string is too short.");
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Pixel data string is too short.");
 
 				int bit_cnt = 0;
 				int byte_cnt = 0;
@@ -327,7 +327,7 @@ namespace ImageFormats
 					if(check == 0)
 						temp_color = FindPaletteEntry(symb, TAbLe);
 							
-					if(igPage.DIB.ColorSpace.Value == ImGearColorSpaceIDs.BlackAndWhite)
+					if(igPage.DIB.ColorSpace.Value == ImGearColorSpaceIDs.Indexed)
 					{						
 						switch(igPage.DIB.ChannelDepths[0])
 						{
@@ -388,8 +388,8 @@ namespace ImageFormats
 		/// <param name="PageNum"></param>
 		/// <param name="ReadMetaData"></param>
 		/// <param name="frmtOptions"></param>
-		/// <returns>IImGearFormatHeader containing current header</returns>
-		public override IImGearFormatHeader DecodeHeader(ImageStream igStream, int PageNum, bool ReadMetaData, IImGearFormatOptions frmtOptions)
+		/// <returns>FormatInfoBase containing current header</returns>
+		public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			// Read seeks to the start itself, so the position on entry does not matter. It leaves
 			// the stream after the color table, which DecodePixels relies on.
@@ -649,13 +649,13 @@ namespace ImageFormats
 			};
 		}
     
-		public override IImGearFormatOptions GetOptions()
+		public override Codecs.FormatOptions GetOptions()
 		{
 			XpmOptions frmtOptions = new XpmOptions();
 			return frmtOptions;
 		}
 
-		public override int GetPageCount(ImageStream Stream, IImGearFormatOptions FrmtOptions)
+		public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
 		{
 			// Every stream is reported as a single page.
 			return 1;
@@ -665,28 +665,28 @@ namespace ImageFormats
 		/// The accepted targets are indexed BlackAndWhite pages of 1 to 8 bits. WritePage turns a
 		/// null result into an unsupported-compression error.
 		/// </summary>
-		public override SavingParams PrepareSavingParams(ImGearRasterPage page, IImGearFormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			XpmOptions xpmOptions = (XpmOptions)frmtOptions;
 
 			// supported only indexed images with 1 to 8 bits per pixel
 			ArrayList reqModifications = new ArrayList();
-			reqModifications.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BlackAndWhite, 1, 0, null));
-			reqModifications.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BlackAndWhite, 2, 0, null));
-			reqModifications.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BlackAndWhite, 3, 0, null));
-			reqModifications.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BlackAndWhite, 4, 0, null));
-			reqModifications.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BlackAndWhite, 5, 0, null));
-			reqModifications.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BlackAndWhite, 6, 0, null));
-			reqModifications.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BlackAndWhite, 7, 0, null));
-			reqModifications.Add(new ColorSpaceDescriptor(ImGearColorSpaceIDs.BlackAndWhite, 8, 0, null));
+			reqModifications.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
+			reqModifications.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 2, 0, null));
+			reqModifications.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 3, 0, null));
+			reqModifications.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 4, 0, null));
+			reqModifications.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 5, 0, null));
+			reqModifications.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 6, 0, null));
+			reqModifications.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 7, 0, null));
+			reqModifications.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 8, 0, null));
 
 			// The palette check below runs only when buffers are allocated; otherwise prepared is
 			// returned unchecked.
-			SavingParams prepared = SavingParamsBuilder.Prepare(page, reqModifications, saveOptions, allocateBuffers);
+			ConversionResult prepared = SavingParamsBuilder.Prepare(page, reqModifications, saveOptions, allocateBuffers);
 
 			// Can't handle RGB
 			if (allocateBuffers && prepared != null && prepared.Buffer.Palette == null)
-				ImGearException.ThrowError(ImGearErrorCodes.IGR_E_BADARG, "Palette required for Indexed colorspace.");
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Palette required for Indexed colorspace.");
 
 			return prepared;
 		}
@@ -696,7 +696,7 @@ namespace ImageFormats
 		/// </summary>
 		/// <param name="s">Stream to write to.</param>
 		/// <param name="cs">String to write.</param>
-		private void WriteBytes(ImageStream s, string cs)
+		private void WriteBytes(EndianStream s, string cs)
 		{
 			byte[] b = AsciiConverter.GetBytes(cs);
 			s.WriteBytes(b);
@@ -763,25 +763,25 @@ namespace ImageFormats
         /// Write an image to the given stream.
         /// </summary>
         /// <param name="Page">Should be an ImGearRasterPage from an ImGearCommonPage.</param>
-		/// <param name="Stream">ImageStream instance to write to.</param>
+		/// <param name="Stream">EndianStream instance to write to.</param>
 		/// <param name="PageNum">Ignored.</param>
 		/// <param name="Compression">ImGearCompressions.</param>
 		/// <param name="SaveMode">ImGearSavingModes.</param>
 		/// <param name="saveOptions">ImGearSaveOptions.</param>
 		/// <param name="frmtOptions">Options for saving.</param>
 		public override void WritePage(ImGearRasterPage Page,
-			ImageStream Stream, 
+			EndianStream Stream, 
 			int PageNum,
 			ImGearCompressions Compression,
 			ImGearSavingModes SaveMode,
             ImGearSaveOptions saveOptions,
-            IImGearFormatOptions frmtOptions)
+            Codecs.FormatOptions frmtOptions)
 		{
 			// pre-save modifications
-			using (SavingParams prepped = PrepareSavingParams(Page, frmtOptions, Compression, saveOptions))
+			using (ConversionResult prepped = PrepareSavingParams(Page, frmtOptions, Compression, saveOptions))
 			{
 				if (prepped == null)
-					ImGearException.ThrowError(ImGearErrorCodes.IGR_E_UNSUPCOMP, "The image is incompatible with the output format and/or compression.", 44, (int)Compression);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 44, (int)Compression);
 
 				XpmHeader header = new XpmHeader();
 				WriteHeader(Page, Stream, prepped, header);
@@ -794,7 +794,7 @@ namespace ImageFormats
 		/// </summary>
 		/// <param name="formatHeader"></param>
 		/// <returns>ImGearRasterPage object filles with XPM (+) header</returns>
-		public override ImGearRasterPage CreatePage(IImGearFormatHeader formatHeader)
+		public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
 		{
 			// Up to 2 colors gives a 1-bit BlackAndWhite page, up to 256 an indexed page of
 			// BitDepth bits, and more an 8-8-8 RGB page. The Decoder chosen here must agree with
@@ -807,14 +807,14 @@ namespace ImageFormats
 			if(TAbLe.nColors <= 2)
 			{
 				PaletteDepth    = new int[]{1};
-				ColorSpace      = new ImGearColorSpace(ImGearColorSpaceIDs.BlackAndWhite);
+				ColorSpace      = new ImGearColorSpace(ImGearColorSpaceIDs.Indexed);
 				TAbLe.Decoder = m_DecodeLine_1_BPP;
 			}
 			else if(TAbLe.nColors <= 0x100)
 			{
 				// BitDepth comes from FillPalette: 3 to 4 colors give 2, and 129 to 256 give 8.
 				PaletteDepth    = new int[]{TAbLe.BitDepth};
-				ColorSpace      = new ImGearColorSpace(ImGearColorSpaceIDs.BlackAndWhite);
+				ColorSpace      = new ImGearColorSpace(ImGearColorSpaceIDs.Indexed);
 				TAbLe.Decoder = m_DecodeLine_2x_BPP;
 			}
 			else
@@ -827,12 +827,12 @@ namespace ImageFormats
 			Page = new ImGearRasterPage(TAbLe.Width, TAbLe.Height, ColorSpace, PaletteDepth, false);
 
 			// Create transparency for XPM page
-			if (ColorSpace.Value == (ImGearColorSpaceIDs)(ImGearColorSpaceIDs.BlackAndWhite) && ((IImGearFormatHeader)TAbLe).GetPalette() != null)
+			if (ColorSpace.Value == (ImGearColorSpaceIDs)(ImGearColorSpaceIDs.Indexed) && ((FormatInfoBase)TAbLe).GetPalette() != null)
 			{
 				// GetPalette is non-null only when FillPalette ran, that is for 256 colors or
 				// fewer. If several entries are symbolic None, the last one sets the transparency;
 				// FillPalette has given them all the same color.
-				for(int ind=0; ind<TAbLe.nColors && ind < ((IImGearFormatHeader)TAbLe).GetPalette().Length; ind++)
+				for(int ind=0; ind<TAbLe.nColors && ind < ((FormatInfoBase)TAbLe).GetPalette().Length; ind++)
 				{
                     if(TAbLe.Palettes[ind].symbolic != null && StringCaseInsensitive(TAbLe.Palettes[ind].symbolic, STR_NONE))
                         Page.Transparency = new ImGearTransparency(TAbLe.Palettes[ind].color.Red, TAbLe.Palettes[ind].color.Green, TAbLe.Palettes[ind].color.Blue);
@@ -841,7 +841,7 @@ namespace ImageFormats
 
 			Page.DIB.ImageResolution    = TAbLe.Resolution;
 
-			Page.Metadata.Child = ((IImGearFormatHeader)TAbLe).GetMetadata();
+			Page.Metadata.Child = ((FormatInfoBase)TAbLe).GetMetadata();
 			return Page;
 		}
 
@@ -852,7 +852,7 @@ namespace ImageFormats
 		/// <param name="comparator"></param>
 		/// <param name="stop_pos"></param>
 		/// <returns>true is comparison is succesfull otherwise returns false</returns>
-		public static bool  StreamContains(ImageStream igStream, string comparator, int stop_pos)
+		public static bool  StreamContains(EndianStream igStream, string comparator, int stop_pos)
 		{
 			// Slides a window the length of comparator over the stream one byte at a time and
 			// compares it ordinally. With stop_pos above zero, at most stop_pos -
@@ -890,11 +890,11 @@ namespace ImageFormats
 		}
 
 		/// <summary>
-		/// Checks if ImageStream contains XPM data
+		/// Checks if EndianStream contains XPM data
 		/// </summary>
 		/// <param name="igStream"></param>
 		/// <returns>true if igStream contains XPM data otherwise false</returns>
-		public override bool CanBeDetected(ImageStream igStream)
+		public override bool CanBeDetected(EndianStream igStream)
 		{
 			// The stream must be longer than seven bytes. The first two tests look only at the
 			// leading bytes. The third also needs "#define" and then "format", each within a

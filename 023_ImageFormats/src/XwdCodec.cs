@@ -1,5 +1,5 @@
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using System;
 using System.IO;
 using ImageGear.Formats;
@@ -8,20 +8,20 @@ namespace ImageFormats
 {
     internal partial class XwdCodec : RasterFormatBase
     {
-        private partial class XwdHeader : __n4e07408562bedb8b60ce05c1
+        private partial class XwdHeader : FormatInfoBase
         {
             public XwdHeader()
             {
                 ig = new ImGearResolution();
-                ig.Units = ImGearResolutionUnits.Inch;
+                ig.Units = ImGearResolutionUnits.INCHES;
 
                 ig.XNumerator = ig.YNumerator = 0;
                 ig.XDenominator = ig.YDenominator = 1;
             }
 
-            private void WriteColorMap(ImageStream stream, SavingParams settings, ImGearRasterPage igPage)
+            private void WriteColorMap(EndianStream stream, ConversionResult settings, ImGearRasterPage igPage)
             {
-                ImGearRGBQuad[] igRGBQuad = settings.a.Palette;
+                ImGearRGBQuad[] igRGBQuad = settings.ColorSpaceAttribs.Palette;
                 if (igRGBQuad.Length > 0)
                 {
                     X11_COLOR_MAP xColMap = new X11_COLOR_MAP();
@@ -36,93 +36,93 @@ namespace ImageFormats
                         xColMap.green = (ushort)(igRGBQuad[i].Green << 8);
                         xColMap.blue = (ushort)(igRGBQuad[i].Blue << 8);
 
-                        stream.x(xColMap.entry_number);
-                        stream.__nef2d127de37b942baad06145(xColMap.red);
-                        stream.__nef2d127de37b942baad06145(xColMap.green);
-                        stream.__nef2d127de37b942baad06145(xColMap.blue);
-                        stream.c(xColMap.flags);
-                        stream.c(xColMap.padding);
+                        stream.WriteUInt32(xColMap.entry_number);
+                        stream.WriteUInt16(xColMap.red);
+                        stream.WriteUInt16(xColMap.green);
+                        stream.WriteUInt16(xColMap.blue);
+                        stream.WriteByteValue((byte)xColMap.flags);
+                        stream.WriteByteValue((byte)xColMap.padding);
                     }
                 }
             }
 
-            public void ReadHeader(ImageStream stream)
+            public void ReadHeader(EndianStream stream)
             {
-                stream.a(IGByteOrder.BigEndian);
+                stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
-                ib = (uint)stream.b9();
-                ic = (uint)stream.b9();
+                ib = (uint)stream.ReadInt32();
+                ic = (uint)stream.ReadInt32();
 
                 switch (ic)
                 {
                     case (uint)File_Version.XWD_FILE_VERSION:
-                        ie.pixmap_format = (uint)stream.b9();
-                        ie.pixmap_depth = (uint)stream.b9();
-                        ie.pixmap_width = (uint)stream.b9();
-                        ie.pixmap_height = (uint)stream.b9();
-                        ie.x_offset = (uint)stream.b9();
-                        ie.byte_order = (uint)stream.b9();
-                        ie.bitmap_unit = (uint)stream.b9();
-                        ie.bitmap_bit_order = (uint)stream.b9();
-                        ie.bitmap_pad = (uint)stream.b9();
-                        ie.bits_per_pixel = (uint)stream.b9();
-                        ie.bytes_per_line = (uint)stream.b9();
-                        ie.visual_class = (uint)stream.b9();
-                        ie.red_mask = (uint)stream.b9();
-                        ie.green_mask = (uint)stream.b9();
-                        ie.blue_mask = (uint)stream.b9();
-                        ie.bits_per_rgb = (uint)stream.b9();
+                        ie.pixmap_format = (uint)stream.ReadInt32();
+                        ie.pixmap_depth = (uint)stream.ReadInt32();
+                        ie.pixmap_width = (uint)stream.ReadInt32();
+                        ie.pixmap_height = (uint)stream.ReadInt32();
+                        ie.x_offset = (uint)stream.ReadInt32();
+                        ie.byte_order = (uint)stream.ReadInt32();
+                        ie.bitmap_unit = (uint)stream.ReadInt32();
+                        ie.bitmap_bit_order = (uint)stream.ReadInt32();
+                        ie.bitmap_pad = (uint)stream.ReadInt32();
+                        ie.bits_per_pixel = (uint)stream.ReadInt32();
+                        ie.bytes_per_line = (uint)stream.ReadInt32();
+                        ie.visual_class = (uint)stream.ReadInt32();
+                        ie.red_mask = (uint)stream.ReadInt32();
+                        ie.green_mask = (uint)stream.ReadInt32();
+                        ie.blue_mask = (uint)stream.ReadInt32();
+                        ie.bits_per_rgb = (uint)stream.ReadInt32();
 
-                        ie.number_of_colors = (uint)stream.b9();
-                        ie.color_map_entries = (uint)stream.b9();
-                        ie.window_width = (uint)stream.b9();
-                        ie.window_height = (uint)stream.b9();
-                        ie.window_x = (uint)stream.b9();
-                        ie.window_y = (uint)stream.b9();
-                        ie.window_border_width = (uint)stream.b9();
+                        ie.number_of_colors = (uint)stream.ReadInt32();
+                        ie.color_map_entries = (uint)stream.ReadInt32();
+                        ie.window_width = (uint)stream.ReadInt32();
+                        ie.window_height = (uint)stream.ReadInt32();
+                        ie.window_x = (uint)stream.ReadInt32();
+                        ie.window_y = (uint)stream.ReadInt32();
+                        ie.window_border_width = (uint)stream.ReadInt32();
 
                         if (ie.color_map_entries > 256)
                         {
-                            ImGearException.ThrowError(ImGearErrorCodes.InvalidImageProperties, "Invalid color map entries.", (int)FormatTypes.XWD, (int)ie.color_map_entries);
+                            ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid color map entries.", (int)ImGearFormats.XWD, (int)ie.color_map_entries);
                         }
                         if (ie.bytes_per_line > int.MaxValue)
                         {
-                            ImGearException.ThrowError(ImGearErrorCodes.InvalidImageProperties, "Invalid bytes per line.", (int)FormatTypes.XWD, (int)ie.bytes_per_line);
+                            ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid bytes per line.", (int)ImGearFormats.XWD, (int)ie.bytes_per_line);
                         }
-                        stream.Seek(ib - 100, IGSeekOrigin.Current); // skip the rest of the header after its fixed part
+                        stream.Seek(ib - 100, IGSeekOrigin.CURRENT); // skip the rest of the header after its fixed part
                         // Read color map.
-                        base.a(new ImGearRGBQuad[ie.color_map_entries]);
+                        base.Palette = new ImGearRGBQuad[ie.color_map_entries];
                         X11_COLOR_MAP xColMapTemp;
                         if (ie.color_map_entries != 0)
                         {
                             for (int i = 0; i < ie.color_map_entries; i++)
                             {
-                                xColMapTemp.entry_number = (uint)stream.b9();
-                                xColMapTemp.red = (ushort)stream.a();
-                                xColMapTemp.green = (ushort)stream.a();
-                                xColMapTemp.blue = (ushort)stream.a();
+                                xColMapTemp.entry_number = (uint)stream.ReadInt32();
+                                xColMapTemp.red = (ushort)stream.ReadInt16();
+                                xColMapTemp.green = (ushort)stream.ReadInt16();
+                                xColMapTemp.blue = (ushort)stream.ReadInt16();
                                 xColMapTemp.flags = stream.ReadByte();
                                 xColMapTemp.padding = stream.ReadByte();
-                                base.a()[i].Red = (byte)(xColMapTemp.red >> 8);
-                                base.a()[i].Green = (byte)(xColMapTemp.green >> 8);
-                                base.a()[i].Blue = (byte)(xColMapTemp.blue >> 8);
+                                base.Palette[i].Red = (byte)(xColMapTemp.red >> 8);
+                                base.Palette[i].Green = (byte)(xColMapTemp.green >> 8);
+                                base.Palette[i].Blue = (byte)(xColMapTemp.blue >> 8);
                             }
                         }
                         break;
 
                     default:
-                        ImGearException.ThrowError(ImGearErrorCodes.IllegalImageFormat, "File version not supported yet.", (int)FormatTypes.XWD, (int)ic);
+                        ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "File version not supported yet.", (int)ImGearFormats.XWD, (int)ic);
                         break;
                 }
             }
 
             public override ImGearCompressions CommonCompression
             {
-                get { return ImGearCompressions.None; }
+                get { return ImGearCompressions.NONE; }
             }
         }
 
-        private class XwdFormatOptions : __n5feceb66ffc86f38d952786c
+        private class XwdFormatOptions : Codecs.FormatOptions
         {
             public XwdFormatOptions()
             {
@@ -131,7 +131,7 @@ namespace ImageFormats
 
         public XwdCodec()
         {
-            p();
+            RegisterFormat();
             Initialize();
         }
 
@@ -152,14 +152,14 @@ namespace ImageFormats
             }
         }
 
-        private void DecodeBilevel(ImageStream stream, ImGearRasterPage page, XwdHeader header)
+        private void DecodeBilevel(EndianStream stream, ImGearRasterPage page, XwdHeader header)
         {
-            BilevelDib igDIB = (BilevelDib)((ImGearPage)page).DIB;
+            RunLengthDib igDIB = (RunLengthDib)((ImGearPage)page).DIB;
 
             int inRawLength = (int)header.ie.bytes_per_line;
             int outRawLength = GetRowByteCount(igDIB.Width, 1);
             byte[] inPixels = new byte[Math.Max(outRawLength, inRawLength)];
-            int[] temp1 = BitLineConverter.b(igDIB.Width);
+            int[] temp1 = PixelStorage.CreateRowBuffer(igDIB.Width);
             try
             {
                 for (int y = 0; y < igDIB.Height; ++y)
@@ -167,17 +167,17 @@ namespace ImageFormats
                     stream.Read(inPixels, 0, inRawLength);
                     if (header.ie.bitmap_bit_order != 1)
                         this.ReverseBits(inPixels, 0, inRawLength);
-                    BitLineConverter.a(inPixels, 0, temp1, igDIB.Width);
-                    igDIB.a[y] = BitLineConverter.b(temp1);
+                    PixelStorage.a(inPixels, 0, temp1, igDIB.Width);
+                    igDIB.RowRuns[y] = PixelStorage.CompactRow(temp1);
                 }
             }
             catch (EndOfStreamException e)
             {
-                ImGearWarning.a(ImGearErrorCodes.FileReadFailed, "XWD file pixel data read failed.");
+                ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "XWD file pixel data read failed.");
             }
             finally
             {
-                stream.Seek(0, IGSeekOrigin.Begin);
+                stream.Seek(0, IGSeekOrigin.BEGIN);
             }
         }
 
@@ -191,15 +191,15 @@ namespace ImageFormats
             return result;
         }
 
-        private void DecodePlanar4(ImageStream stream, ImGearRasterPage page, XwdHeader header)
+        private void DecodePlanar4(EndianStream stream, ImGearRasterPage page, XwdHeader header)
         {
-            RasterDib igDIB = (RasterDib)((ImGearPage)page).DIB;
+            ArrayDIB igDIB = (ArrayDIB)((ImGearPage)page).DIB;
 
             int inRawLength = (int)header.ie.bytes_per_line;
             int inBitLength = (int)header.ie.pixmap_depth;
             byte[] tt = new byte[inRawLength * inBitLength];
             if (inBitLength > 8)
-                ImGearException.ThrowError(ImGearErrorCodes.InvalidImageProperties, "The image header has invalid pixmap_depth value.", (int)FormatTypes.XWD, (int)header.ie.pixmap_depth);
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "The image header has invalid pixmap_depth value.", (int)ImGearFormats.XWD, (int)header.ie.pixmap_depth);
 
             int k;
             long savedFilePos = stream.Position;
@@ -210,7 +210,7 @@ namespace ImageFormats
                     for (k = 0; k < inBitLength; ++k)
                     {
                         stream.Seek(savedFilePos + y * inRawLength + k * inRawLength * igDIB.Height,
-                            IGSeekOrigin.Begin);
+                            IGSeekOrigin.BEGIN);
                         stream.Read(tt, k * inRawLength, inRawLength);
                     }
 
@@ -256,17 +256,17 @@ namespace ImageFormats
             }
             catch (EndOfStreamException e)
             {
-                ImGearWarning.a(ImGearErrorCodes.FileReadFailed, "XWD file pixel data read failed.");
+                ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "XWD file pixel data read failed.");
             }
             finally
             {
-                stream.Seek(0, IGSeekOrigin.Begin);
+                stream.Seek(0, IGSeekOrigin.BEGIN);
             }
         }
 
-        private void DecodePacked4(ImageStream stream, ImGearRasterPage page, XwdHeader header)
+        private void DecodePacked4(EndianStream stream, ImGearRasterPage page, XwdHeader header)
         {
-            RasterDib igDIB = (RasterDib)((ImGearPage)page).DIB;
+            ArrayDIB igDIB = (ArrayDIB)((ImGearPage)page).DIB;
             int rawLength = (int)header.ie.bytes_per_line;
             byte[] bArr = new byte[Math.Max(rawLength, GetRowByteCount(igDIB.Width, 4))];
             for (int h = 0; h < igDIB.Height; h++)
@@ -277,20 +277,20 @@ namespace ImageFormats
                     this.ReverseBits(bArr, 0, rawLength);
                 }
                 ImGearArrayRef raster = igDIB.GetRaster(h);
-                BitLineConverter.g(bArr, 0, (byte[])raster.Content, raster.Offset, igDIB.Width);
+                UnpackNibbles(bArr, 0, (byte[])raster.Content, raster.Offset, igDIB.Width);
             }
         }
 
         // Gets planar pixel data of up to 8 planes from the stream and writes one byte per pixel into the page
-        private void DecodePlanar8(ImageStream stream, ImGearRasterPage page, XwdHeader header)
+        private void DecodePlanar8(EndianStream stream, ImGearRasterPage page, XwdHeader header)
         {
-            RasterDib igDIB = (RasterDib)((ImGearPage)page).DIB;
+            ArrayDIB igDIB = (ArrayDIB)((ImGearPage)page).DIB;
 
             int inRawLength = (int)header.ie.bytes_per_line;
             int inBitLength = (int)header.ie.pixmap_depth;
             byte[] tt = new byte[inRawLength * inBitLength];
             if (inBitLength > 8)
-                ImGearException.ThrowError(ImGearErrorCodes.InvalidImageProperties, "The image header has invalid pixmap_depth value.", (int)FormatTypes.XWD, (int)header.ie.pixmap_depth);
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "The image header has invalid pixmap_depth value.", (int)ImGearFormats.XWD, (int)header.ie.pixmap_depth);
 
             int k;
             long savedFilePos = stream.Position;
@@ -301,7 +301,7 @@ namespace ImageFormats
                     for (k = 0; k < inBitLength; ++k)
                     {
                         stream.Seek(savedFilePos + y * inRawLength + k * inRawLength * igDIB.Height,
-                            IGSeekOrigin.Begin);
+                            IGSeekOrigin.BEGIN);
                         stream.Read(tt, k * inRawLength, inRawLength);
                     }
 
@@ -351,11 +351,11 @@ namespace ImageFormats
             }
             catch (EndOfStreamException e)
             {
-                ImGearWarning.a(ImGearErrorCodes.FileReadFailed, "XWD file pixel data read failed.");
+                ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "XWD file pixel data read failed.");
             }
             finally
             {
-                stream.Seek(0, IGSeekOrigin.Begin);
+                stream.Seek(0, IGSeekOrigin.BEGIN);
             }
         }
 
@@ -402,9 +402,9 @@ namespace ImageFormats
             return retVal;
         }
 
-        private void DecodePacked8(ImageStream stream, ImGearRasterPage page, XwdHeader header)
+        private void DecodePacked8(EndianStream stream, ImGearRasterPage page, XwdHeader header)
         {
-            RasterDib igDIB = (RasterDib)((ImGearPage)page).DIB;
+            ArrayDIB igDIB = (ArrayDIB)((ImGearPage)page).DIB;
 
             int rawLength = (int)header.ie.bytes_per_line;
             int rowLength = Math.Min(rawLength, igDIB.Width);
@@ -485,9 +485,9 @@ namespace ImageFormats
             }
         }
 
-        private void DecodeRgb(ImageStream stream, ImGearRasterPage page, XwdHeader header)
+        private void DecodeRgb(EndianStream stream, ImGearRasterPage page, XwdHeader header)
         {
-            RasterDib igDIB = (RasterDib)((ImGearPage)page).DIB;
+            ArrayDIB igDIB = (ArrayDIB)((ImGearPage)page).DIB;
             RGB_MASK_PARAM rgm = GetRgbMaskParams(header);
             int outRawLength = (int)header.ie.bytes_per_line;
             byte[] inPixData = new byte[outRawLength];
@@ -516,11 +516,11 @@ namespace ImageFormats
             }
             catch (EndOfStreamException e)
             {
-                ImGearWarning.a(ImGearErrorCodes.FileReadFailed, "XWD file pixel data read failed.");
+                ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "XWD file pixel data read failed.");
             }
             finally
             {
-                stream.Seek(0, IGSeekOrigin.Begin);
+                stream.Seek(0, IGSeekOrigin.BEGIN);
             }
         }
 
@@ -554,7 +554,7 @@ namespace ImageFormats
             return decodingAction;
         }
 
-        public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 formatHeader)
+        public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
         {
             XwdHeader header = (XwdHeader)formatHeader;
 
@@ -604,20 +604,20 @@ namespace ImageFormats
             ImGearRasterPage retVal = null;
             retVal = new ImGearRasterPage((int)header.ie.pixmap_width, (int)header.ie.pixmap_height, imgCsSpace, nBits, false);
             retVal.DIB.ImageResolution = header.ig;
-            retVal.Metadata.Child = header.a();
+            retVal.Metadata.Child = header.Metadata;
             return retVal;
         }
 
-        public override bool CanBeDetected(ImageStream stream)
+        public override bool CanBeDetected(EndianStream stream)
         {
             bool retVal = false;
             if (!stream.CheckLength(8))
                 return retVal;
 
             XwdHeader header = new XwdHeader();
-            stream.a(IGByteOrder.BigEndian);
-            header.ib = (uint)stream.b9();
-            header.ic = (uint)stream.b9();
+            stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
+            header.ib = (uint)stream.ReadInt32();
+            header.ic = (uint)stream.ReadInt32();
 
             switch (header.ic)
             {
@@ -625,14 +625,14 @@ namespace ImageFormats
                     retVal = true;
                     break;
                 case (uint)File_Version.XWD_FILE_VERSION:
-                    header.ie.pixmap_format = (uint)stream.b9();
-                    header.ie.pixmap_depth = (uint)stream.b9();
-                    header.ie.pixmap_width = (uint)stream.b9();
-                    header.ie.pixmap_height = (uint)stream.b9();
-                    header.ie.x_offset = (uint)stream.b9();
-                    header.ie.byte_order = (uint)stream.b9();
-                    header.ie.bitmap_unit = (uint)stream.b9();
-                    header.ie.bitmap_bit_order = (uint)stream.b9();
+                    header.ie.pixmap_format = (uint)stream.ReadInt32();
+                    header.ie.pixmap_depth = (uint)stream.ReadInt32();
+                    header.ie.pixmap_width = (uint)stream.ReadInt32();
+                    header.ie.pixmap_height = (uint)stream.ReadInt32();
+                    header.ie.x_offset = (uint)stream.ReadInt32();
+                    header.ie.byte_order = (uint)stream.ReadInt32();
+                    header.ie.bitmap_unit = (uint)stream.ReadInt32();
+                    header.ie.bitmap_bit_order = (uint)stream.ReadInt32();
                     if ((header.ie.pixmap_format == 0 || header.ie.pixmap_format == 1 || header.ie.pixmap_format == 2) &&
                         (header.ie.byte_order == 0 || header.ie.byte_order == 1) &&
                         (header.ie.bitmap_unit == 8 || header.ie.bitmap_unit == 16 || header.ie.bitmap_unit == 32) &&
@@ -645,76 +645,76 @@ namespace ImageFormats
             return retVal;
         }
 
-        public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ImageStream stream, int PageNum, bool ReadMetaData,
-            __n5feceb66ffc86f38d952786c frmtOptions)
+        public override FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData,
+            Codecs.FormatOptions frmtOptions)
         {
             XwdHeader header = new XwdHeader(); //uses this to store header data
             header.ReadHeader(stream);
             if (ReadMetaData)
             {
-                header.a(new ImGearMetadataTree(ImGearMetadataFormats.XWD, (int)
-                ImGearMetadataFormats.XWD));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 1,
-                    header.ib, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 2,
-                    header.ic, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 3,
-                    header.ie.pixmap_format, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 4,
-                    header.ie.pixmap_depth, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 5,
-                    header.ie.pixmap_width, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 6,
-                    header.ie.pixmap_height, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 7,
-                    header.ie.x_offset, ImGearNativeDataTypes.UInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 8,
-                    header.ie.byte_order, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 9,
-                    header.ie.bitmap_unit, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 10,
-                    header.ie.bitmap_bit_order, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 11,
-                    header.ie.bitmap_pad, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 12,
-                    header.ie.bits_per_pixel, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 13,
-                    header.ie.bytes_per_line, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 14,
-                    header.ie.visual_class, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 15,
-                    header.ie.red_mask, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 16,
-                    header.ie.green_mask, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 17,
-                    header.ie.blue_mask, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 18,
-                    header.ie.bits_per_rgb, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 19,
-                    header.ie.number_of_colors, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD, 20,
-                    header.ie.color_map_entries, ImGearNativeDataTypes.UInt32, true));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD,
-                    21, header.ie.window_width, ImGearNativeDataTypes.UInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD,
-                    22, header.ie.window_height, ImGearNativeDataTypes.UInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD,
-                    23, header.ie.window_x, ImGearNativeDataTypes.UInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD,
-                    24, header.ie.window_y, ImGearNativeDataTypes.UInt32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.XWD,
-                    25, header.ie.window_border_width, ImGearNativeDataTypes.UInt32, false));
+                header.Metadata = (new ImGearMetadataTree(ImGearMetadataFormats.ImGearXWD, (int)
+                ImGearMetadataFormats.ImGearXWD));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 1,
+                    header.ib, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 2,
+                    header.ic, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 3,
+                    header.ie.pixmap_format, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 4,
+                    header.ie.pixmap_depth, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 5,
+                    header.ie.pixmap_width, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 6,
+                    header.ie.pixmap_height, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 7,
+                    header.ie.x_offset, ImGearNativeDataTypes.UINT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 8,
+                    header.ie.byte_order, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 9,
+                    header.ie.bitmap_unit, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 10,
+                    header.ie.bitmap_bit_order, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 11,
+                    header.ie.bitmap_pad, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 12,
+                    header.ie.bits_per_pixel, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 13,
+                    header.ie.bytes_per_line, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 14,
+                    header.ie.visual_class, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 15,
+                    header.ie.red_mask, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 16,
+                    header.ie.green_mask, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 17,
+                    header.ie.blue_mask, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 18,
+                    header.ie.bits_per_rgb, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 19,
+                    header.ie.number_of_colors, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD, 20,
+                    header.ie.color_map_entries, ImGearNativeDataTypes.UINT32, true));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD,
+                    21, header.ie.window_width, ImGearNativeDataTypes.UINT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD,
+                    22, header.ie.window_height, ImGearNativeDataTypes.UINT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD,
+                    23, header.ie.window_x, ImGearNativeDataTypes.UINT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD,
+                    24, header.ie.window_y, ImGearNativeDataTypes.UINT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearXWD,
+                    25, header.ie.window_border_width, ImGearNativeDataTypes.UINT32, false));
             }
 
             return header;
         }
 
-        public override __n5feceb66ffc86f38d952786c GetOptions()
+        public override Codecs.FormatOptions GetOptions()
         {
             return null; //we have no options in XWD
         }
 
-        public override int GetPageCount(ImageStream Stream, __n5feceb66ffc86f38d952786c FrmtOptions)
+        public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
         {
             return 1;
         }
@@ -752,14 +752,14 @@ namespace ImageFormats
             if (testnode != null && testnode is ImGearMetadataTree)
             {
                 ImGearMetadataTree tree = (ImGearMetadataTree)testnode;
-                if (tree.Format == ImGearMetadataFormats.XWD && tree.Tag == (int)ImGearMetadataFormats.XWD)
+                if (tree.Format == ImGearMetadataFormats.ImGearXWD && tree.Tag == (int)ImGearMetadataFormats.ImGearXWD)
                 {
                     foreach (ImGearMetadataNode node in tree.Children)
                     {
                         if (! (node is ImGearMetadataLeaf))
                             continue;
                         ImGearMetadataLeaf leaf = (ImGearMetadataLeaf)node;
-                        if (leaf.Format != ImGearMetadataFormats.XWD || ! (leaf.Data is uint))
+                        if (leaf.Format != ImGearMetadataFormats.ImGearXWD || ! (leaf.Data is uint))
                             break;
 
                         switch (leaf.Tag)
@@ -788,24 +788,24 @@ namespace ImageFormats
             }
         }
 
-        private void WriteData(XwdHeader header, ImGearRasterPage page, ImageStream stream, SavingParams settings)
+        private void WriteData(XwdHeader header, ImGearRasterPage page, EndianStream stream, ConversionResult settings)
         {
             header.ii(header, page, stream, settings);
         }
 
-        public override void WritePage(ImGearRasterPage page, ImageStream stream, int pageNum,
+        public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum,
                 ImGearCompressions compression, ImGearSavingModes saveMode,
-                ImGearSaveOptions saveOptions, __n5feceb66ffc86f38d952786c frmtOptions)
+                ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
         {
-            using (SavingParams settings = a(page, frmtOptions, compression, saveOptions))
+            using (ConversionResult settings = GetSavingParams(page, frmtOptions, compression, saveOptions))
             {
                 if (settings == null)
                 {
-                    ImGearException.ThrowError(ImGearErrorCodes.InvalidOutputFormat, "The image is incompatible with the output format and/or compression.", (int)FormatTypes.XWD, (int)compression);
+                    ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", (int)ImGearFormats.XWD, (int)compression);
                 }
 
                 XwdHeader writeDataParam = new XwdHeader();
-                a(writeDataParam, page, stream, settings);
+                WriteHeader(writeDataParam, page, stream, settings);
                 WriteData(writeDataParam, page, stream, settings);
             }
         }
@@ -814,7 +814,7 @@ namespace ImageFormats
         {
         }
 
-        public override void DecodePixels(ImGearRasterPage igPage, ImageStream stream, __n4e07408562bedb8b60ce05c1 UniHdr)
+        public override void DecodePixels(ImGearRasterPage igPage, EndianStream stream, FormatInfoBase UniHdr)
         {
             XwdHeader header = (XwdHeader)UniHdr;
             header.ih(stream, igPage, header);

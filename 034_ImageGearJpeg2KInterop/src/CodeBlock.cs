@@ -41,7 +41,7 @@ namespace ImageGear.Jpeg2KInterop
 
         public int KMaxPrime
         {
-            // Any exception from the native call goes to a(e) and the getter returns 0, so 0 may
+            // Any exception from the native call goes to CheckException(e) and the getter returns 0, so 0 may
             // mean either a real value or a failed call.
             get
             {
@@ -52,14 +52,14 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (System.Exception e)
                 {
-                    a(e);
+                    CheckException(e);
                 }
                 return kmax_prime;
             }
         } // KMaxPrime
 
         /// <summary>
-        /// Same pattern as KMaxPrime: a failed call reports through a(e) and yields 0.
+        /// Same pattern as KMaxPrime: a failed call reports through CheckException(e) and yields 0.
         /// </summary>
         public int MissingMsbs
         {
@@ -72,14 +72,14 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (System.Exception e)
                 {
-                    a(e);
+                    CheckException(e);
                 }
                 return missing_msbs;
             }
         } // MissingMsbs
 
         /// <summary>
-        /// Same pattern as KMaxPrime: a failed call reports through a(e) and yields 0.
+        /// Same pattern as KMaxPrime: a failed call reports through CheckException(e) and yields 0.
         /// </summary>
         public int NumPasses
         {
@@ -92,7 +92,7 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (System.Exception e)
                 {
-                    a(e);
+                    CheckException(e);
                 }
                 return num_passes;
             }

@@ -123,7 +123,7 @@ namespace ImageGear.Jpeg2KInterop
             {
                 // If the exception is not rethrown, the instance may hold a created but unattached
                 // codestream.
-                this.ProcessException(exception);
+                this.CheckException(exception);
            }
         }
 
@@ -149,7 +149,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -193,7 +193,7 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (Exception exception)
                 {
-                    this.ProcessException(exception);
+                    this.CheckException(exception);
                 }
                 return DwtLevel;
             }
@@ -217,7 +217,7 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (Exception exception)
                 {
-                    this.ProcessException(exception);
+                    this.CheckException(exception);
                 }
                 return nComponents;
             }            
@@ -247,7 +247,7 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (Exception exception)
                 {
-                    this.ProcessException(exception);
+                    this.CheckException(exception);
                 }
             }
         }
@@ -270,7 +270,7 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (Exception exception)
                 {
-                    this.ProcessException(exception);
+                    this.CheckException(exception);
 
                 }
                 return length;
@@ -309,7 +309,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -334,7 +334,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
             
             return tile;
@@ -370,7 +370,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -396,7 +396,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
             
             return nBitDepth;
@@ -422,7 +422,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
             return kduDims;
         }
@@ -446,7 +446,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
             return kduDims;
         }
@@ -469,7 +469,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -495,7 +495,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
 
             }
             return sizParams;
@@ -532,7 +532,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
     }

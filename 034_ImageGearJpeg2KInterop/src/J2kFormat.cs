@@ -3,12 +3,12 @@ using System.Collections;
 using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Formats.JPEG2K;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 namespace ImageGear.Jpeg2KInterop
 {
-	internal partial class J2kFormat : FormatBase
+	internal partial class J2kFormat : RasterFormatBase
 	{
 		private const int TagMethod = 1001;
 		private const int TagBrat = 1002;
@@ -28,7 +28,7 @@ namespace ImageGear.Jpeg2KInterop
 			ClearError();
 		}
 
-		public bool HasCodestreamSignature(ByteStream d)
+		public bool HasCodestreamSignature(EndianStream d)
 		{
 			bool retVal = false;
 
@@ -39,7 +39,7 @@ namespace ImageGear.Jpeg2KInterop
 			{
 				if (d.Length >= 4)
 				{
-					byte[] header = d.ReadRewind(4);
+					byte[] header = d.ReadBytes(4);
 					// These four bytes form the raw codestream start: the SOC marker 0xFF4F
 					// followed by the SIZ marker 0xFF51.
 					if (header[0] == (byte)0xFF &&
@@ -52,12 +52,12 @@ namespace ImageGear.Jpeg2KInterop
 			catch (Exception) { }
 			finally
 			{
-				d.Seek(trace_pos, IGSeekOrigin.SEEK_SET);
+				d.Seek(trace_pos, IGSeekOrigin.BEGIN);
 			}
 			return retVal;
 		}
 
-		public override bool CanBeDetected(ByteStream IOStream)
+		public override bool CanBeDetected(EndianStream IOStream)
 		{
 			bool retVal = HasCodestreamSignature(IOStream);
 
@@ -67,7 +67,7 @@ namespace ImageGear.Jpeg2KInterop
 				// fails.
 				if (!retVal && IOStream.Length >= 23)
 				{
-					byte[] header = IOStream.ReadRewind(23);
+					byte[] header = IOStream.ReadBytes(23);
 					if (header[4] == (byte)'j' &&
 						 header[5] == (byte)'P' &&
 						 header[6] == (byte)' ' &&
@@ -83,14 +83,14 @@ namespace ImageGear.Jpeg2KInterop
 			return retVal;
 		}
 
-		public override int GetPageCount(ByteStream IOStream, ImGearFormatOptions FrmtOptions)
+		public override int GetPageCount(EndianStream IOStream, FormatOptions FrmtOptions)
 		{
 			// This format always reports a single page without reading the stream.
 			int PageCount = 1;
 			return PageCount;
 		}
 
-		public override ImGearHeaderCommon DecodeHeader(ByteStream IOStream, int PageNum, bool ReadMetaData, ImGearFormatOptions FrmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream IOStream, int PageNum, bool ReadMetaData, FormatOptions FrmtOptions)
 		{
 			J2kOptions jp2plgnReadOptions = (J2kOptions)FrmtOptions;
 
@@ -98,11 +98,11 @@ namespace ImageGear.Jpeg2KInterop
 
 			try
 			{
-				intHeader.MetaData = new ImGearMetadataTree(ImGearMetadataFormats.imGearMetadataFormatJP2,
-                    (int)ImGearMetadataFormats.imGearMetadataFormatJP2);
+				intHeader.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearJP2,
+                    (int)ImGearMetadataFormats.ImGearJP2);
 				// Unlike the multi-page reader, the metadata tree is always created, so pages from
 				// this reader always carry one.
-				NetSource source = new NetSource(IOStream, intHeader.MetaData, ImGearMetadataFormats.imGearMetadataFormatJP2);
+				NetSource source = new NetSource(IOStream, intHeader.Metadata, ImGearMetadataFormats.ImGearJP2);
 				NetCompatibleParams netComparams = new NetCompatibleParams(jp2plgnReadOptions,
 					ImGearJPEG2KCompressions.LOSSY, PageNum);
 				ImGearJPEG2KCompressions CurrentCompression = ImGearJPEG2KCompressions.LOSSY;
@@ -142,7 +142,7 @@ namespace ImageGear.Jpeg2KInterop
 				int stride = PixelCopier.GetImageStride(pBPP, pCPS, pWidth);
 
 				if (pWidth < 0 || pHeight < 0 || stride < 0 || (long)pHeight * stride > int.MaxValue)
-					ImGearException.ThrowError(ImGearErrorCodes.IG_ERROR_NOT_SUPPORTED,
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_IMAGE_DIMENSIONS,
 						"The image dimensions are not supported.");
 
 				intHeader.DecompImageData = new byte[pHeight * stride];
@@ -157,12 +157,12 @@ namespace ImageGear.Jpeg2KInterop
 
 				// These leaves are added after decoding, so they follow the native metadata in the
 				// tree. Brat always records LOSSY here, and Bpcc is always 0.
-				intHeader.MetaData.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataFormatJP2, TagBrat,
+				intHeader.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearJP2, TagBrat,
 					(uint)(int)CurrentCompression,
-					ImGearNativeDataTypes.imGearDataTypeINT32, true));
-				intHeader.MetaData.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataFormatJP2, TagBpcc,
+					ImGearNativeDataTypes.INT32, true));
+				intHeader.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearJP2, TagBpcc,
 					(uint)0,
-					ImGearNativeDataTypes.imGearDataTypeINT32, true));
+					ImGearNativeDataTypes.INT32, true));
 			}
 			catch (ImGearException ex)
 			{
@@ -174,19 +174,19 @@ namespace ImageGear.Jpeg2KInterop
 		public static ImGearColorSpace GetColorSpace(ImGearColorSpaceIDs cs, int alphaComponentsCount)
 		{
 			ImGearColorSpace retVal;
-			// One alpha channel is stored with the colour; more than one are flagged as separate
-			// alpha.
+			// One alpha channel is stored with the colour (straight, not premultiplied); more than one are
+			// flagged as the core's extra channels.
 			if (alphaComponentsCount == 0)
 				retVal = new ImGearColorSpace(cs);
 			else if (alphaComponentsCount == 1)
-				retVal = new ImGearColorSpace(cs | ImGearColorSpaceIDs.NonRawAlpha);
+				retVal = new ImGearColorSpace(cs | ImGearColorSpaceIDs.Alpha);
 			else
-				retVal = new ImGearColorSpace(cs | ImGearColorSpaceIDs.NonRawAlpha | ImGearColorSpaceIDs.SeparateNonRawAlpha);
+				retVal = new ImGearColorSpace(cs | ImGearColorSpaceIDs.Alpha | ImGearColorSpaceIDs.Extra);
 
 			return retVal;
 		}
 
-		public override ImGearRasterPage CreatePage(ImGearHeaderCommon Header)
+		public override ImGearRasterPage CreatePage(FormatInfoBase Header)
 		{
 			int[] bps = null;
 			ImGearRasterPage Page = null;
@@ -252,12 +252,12 @@ namespace ImageGear.Jpeg2KInterop
 			// The signed flag from the codestream is passed on so sample values are read as
 			// signed.
 			Page.DIB.Signed = TheHeader.signeddib;
-			Page.Metadata.Child = TheHeader.MetaData;
+			Page.Metadata.Child = TheHeader.Metadata;
 
 			return Page;
 		}
 
-		public override void DecodePixels(ImGearRasterPage Page, ByteStream IOStream, ImGearHeaderCommon Header)
+		public override void DecodePixels(ImGearRasterPage Page, EndianStream IOStream, FormatInfoBase Header)
 		{
 			J2kHeader TheHeader = (J2kHeader)Header;
 
@@ -274,8 +274,8 @@ namespace ImageGear.Jpeg2KInterop
 				{
 					ImGearMetadataTree MDTree = (ImGearMetadataTree)MD;
 
-					if (MDTree.Format == ImGearMetadataFormats.imGearMetadataFormatJP2 &&
-						MDTree.Tag == (long)ImGearMetadataFormats.imGearMetadataFormatJP2)
+					if (MDTree.Format == ImGearMetadataFormats.ImGearJP2 &&
+						MDTree.Tag == (long)ImGearMetadataFormats.ImGearJP2)
 					{
 						foreach (ImGearMetadataNode n in MDTree.Children)
 						{
@@ -285,7 +285,7 @@ namespace ImageGear.Jpeg2KInterop
 
 								// Scanning stops at the first leaf of another format; later leaves
 								// are ignored.
-								if (mDataLeaf.Format != ImGearMetadataFormats.imGearMetadataFormatJP2)
+								if (mDataLeaf.Format != ImGearMetadataFormats.ImGearJP2)
 									break;
 								switch ((int)mDataLeaf.Tag)
 								{
@@ -318,7 +318,7 @@ namespace ImageGear.Jpeg2KInterop
 			return retVal;
 		}
 
-		public override SaveContext PrepareSavingParams(ImGearRasterPage Page, ImGearFormatOptions FrmtOptions,
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage Page, FormatOptions FrmtOptions,
 						ImGearCompressions Compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			ArrayList SSDA = new ArrayList();
@@ -327,38 +327,38 @@ namespace ImageGear.Jpeg2KInterop
 
 			if (jp2plgnWriteOptions.FileFormat == ImGearJPEG2KType.FILE_FORMAT)
 			{
-				SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.I, 1, 0, null));
-				SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.I, 4, 0, null));
-				SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.I, 8, 0, null));
+				SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.I, 1, 0, null));
+				SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.I, 4, 0, null));
+				SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.I, 8, 0, null));
 			}
 
-			SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.Gy, 8, 0, null));
-			SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.Gy, 16, 0, null));
-			SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.RGB, 8, 0, null));
+			SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.Gy, 8, 0, null));
+			SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.Gy, 16, 0, null));
+			SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, null));
 
-			SaveContext SP = SaveParamsBuilder.Build((ImGearPage)Page, SSDA, saveOptions, allocateBuffers);
+			ConversionResult SP = RasterConversion.PrepareForSave((ImGearPage)Page, SSDA, saveOptions, allocateBuffers);
 
 			return SP;
 		}
 
-		public override void WritePage(ImGearRasterPage Page, ByteStream IOStream, int PageNum, ImGearCompressions Compression,
-			ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, ImGearFormatOptions FrmtOptions)
+		public override void WritePage(ImGearRasterPage Page, EndianStream IOStream, int PageNum, ImGearCompressions Compression,
+			ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
 		{
-			using (SaveContext sprms = base.PrepareSavingParams(Page, FrmtOptions, Compression, SaveOptions))
+			using (ConversionResult sprms = base.GetSavingParams(Page, FrmtOptions, Compression, SaveOptions))
 			{
 				WritePageData(Page, IOStream, PageNum, Compression, SaveMode, SaveOptions, FrmtOptions, sprms);
 			}
 		}
 
-		public void WritePageData(ImGearRasterPage Page, ByteStream IOStream, int PageNum, ImGearCompressions Compression,
-			ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, ImGearFormatOptions FrmtOptions, SaveContext SP)
+		public void WritePageData(ImGearRasterPage Page, EndianStream IOStream, int PageNum, ImGearCompressions Compression,
+			ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions, ConversionResult SP)
 		{
 			// A null context means no listed layout matched the page; the error reports the JP2
 			// format and requested compression.
 			if (SP == null)
-				ImGearException.ThrowError(ImGearErrorCodes.IG_ERROR_NOT_SUPPORTED,
+				ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE,
 					"The image is incompatible with the output format and/or compression.",
-					(int)ImGearMetadataFormats.imGearMetadataFormatJP2, (int)Compression);
+					(int)ImGearMetadataFormats.ImGearJP2, (int)Compression);
 
 			J2kOptions jp2plgnWriteOptions = (J2kOptions)FrmtOptions;
 
@@ -368,14 +368,14 @@ namespace ImageGear.Jpeg2KInterop
 			intHeader.Init(Page, TheMetaData, jp2plgnWriteOptions, IOStream, SP);
 		}
 
-		internal partial class J2kOptions : ImGearFormatOptions
+		internal partial class J2kOptions : FormatOptions
 		{
 			public J2kOptions()
 			{
 			}
 		}
 
-		internal partial class J2kHeader : ImGearHeaderCommon
+		internal partial class J2kHeader : FormatInfoBase
 		{
 			public bool signeddib
 			{

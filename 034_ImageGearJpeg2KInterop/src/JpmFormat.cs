@@ -4,12 +4,12 @@ using System.Runtime.InteropServices;
 using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Formats.JPEG2K;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 
 namespace ImageGear.Jpeg2KInterop
 {
-	internal partial class JpmFormat : FormatBase
+	internal partial class JpmFormat : RasterFormatBase
 	{
 		private const int TagUlst = 1003;
 		private const int TagCreatorName = 1006;
@@ -26,7 +26,7 @@ namespace ImageGear.Jpeg2KInterop
 			ClearError();
 		}
 
-		public override bool CanBeDetected(ByteStream IOStream)
+		public override bool CanBeDetected(EndianStream IOStream)
 		{
 			bool retVal = false;
 
@@ -34,9 +34,9 @@ namespace ImageGear.Jpeg2KInterop
 			{
 				if (IOStream.Length >= 23)
 				{
-					// ReadRewind leaves the stream where it was, so the probe does not move the
+					// The detection wrapper puts the stream back where it was, so the probe does not move the
 					// caller's position.
-					byte[] header = IOStream.ReadRewind(23);
+					byte[] header = IOStream.ReadBytes(23);
 					// A box-based file keeps its four-byte type at offsets 4..7 and its brand at
 					// 20..22, so 23 bytes are the least that can be tested; a shorter stream is
 					// never detected.
@@ -57,14 +57,14 @@ namespace ImageGear.Jpeg2KInterop
 			return retVal;
 		}
 
-		public override int GetPageCount(ByteStream IOStream, ImGearFormatOptions FrmtOptions)
+		public override int GetPageCount(EndianStream IOStream, FormatOptions FrmtOptions)
 		{
 			JpmOptions native_options = (JpmOptions)FrmtOptions;
 
 			int retVal = 0;
 
 			// No metadata tree is passed, so counting pages never fills metadata.
-			NetSource source = new NetSource(IOStream, null, ImGearMetadataFormats.imGearMetadataFormatMJ2);
+			NetSource source = new NetSource(IOStream, null, ImGearMetadataFormats.ImGearMJ2);
 
 			NetCompatibleParams parametersNETComParams = new NetCompatibleParams(native_options,
 				ImGearJPEG2KCompressions.LOSSY, 0);
@@ -79,7 +79,7 @@ namespace ImageGear.Jpeg2KInterop
 			return retVal;
 		}
 
-		public override ImGearHeaderCommon DecodeHeader(ByteStream IOStream, int PageNum, bool ReadMetaData, ImGearFormatOptions FrmtOptions)
+		public override FormatInfoBase DecodeHeader(EndianStream IOStream, int PageNum, bool ReadMetaData, FormatOptions FrmtOptions)
 		{
 			JpmOptions native_options = (JpmOptions)FrmtOptions;
 			JpmHeader intHeader = new JpmHeader();
@@ -88,11 +88,11 @@ namespace ImageGear.Jpeg2KInterop
 			{
 				// The tree is created only when metadata is asked for; otherwise MetaData stays
 				// null and CreatePage attaches null to the page.
-				intHeader.MetaData = ReadMetaData
-					? new ImGearMetadataTree(ImGearMetadataFormats.imGearMetadataFormatMJ2,
-						(int)ImGearMetadataFormats.imGearMetadataFormatMJ2)
+				intHeader.Metadata = ReadMetaData
+					? new ImGearMetadataTree(ImGearMetadataFormats.ImGearMJ2,
+						(int)ImGearMetadataFormats.ImGearMJ2)
 					: null;
-				NetSource source = new NetSource(IOStream, intHeader.MetaData, ImGearMetadataFormats.imGearMetadataFormatMJ2);
+				NetSource source = new NetSource(IOStream, intHeader.Metadata, ImGearMetadataFormats.ImGearMJ2);
 
 				NetCompatibleParams netComparams = new NetCompatibleParams(native_options, ImGearJPEG2KCompressions.LOSSY,
 					PageNum);
@@ -115,7 +115,7 @@ namespace ImageGear.Jpeg2KInterop
 				// 60000-byte stride is 2.4e9 bytes, over int.MaxValue, so it is refused before
 				// allocation.
 				if (pWidth < 0 || pHeight < 0 || stride < 0 || (long)pHeight * stride > int.MaxValue)
-					ImGearException.ThrowError(ImGearErrorCodes.IG_ERROR_NOT_SUPPORTED,
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_IMAGE_DIMENSIONS,
 						"The image dimensions are not supported.");
 
 				// The whole page is decoded here, at header time; DecodePixels only copies this
@@ -141,7 +141,7 @@ namespace ImageGear.Jpeg2KInterop
 			return intHeader;
 		}
 
-		public override ImGearRasterPage CreatePage(ImGearHeaderCommon Header)
+		public override ImGearRasterPage CreatePage(FormatInfoBase Header)
 		{
 			int[] bps = null;
 			ImGearRasterPage Page = null;
@@ -191,12 +191,12 @@ namespace ImageGear.Jpeg2KInterop
 			// default values.
 			Page.DIB.ImageResolution = new ImGearResolution(TheHeader.ResolutionX, 1, TheHeader.ResolutionY, 1, ImGearResolutionUnits.INCHES);
 
-			Page.Metadata.Child = TheHeader.MetaData;
+			Page.Metadata.Child = TheHeader.Metadata;
 
 			return Page;
 		}
 
-		public override void DecodePixels(ImGearRasterPage Page, ByteStream IOStream, ImGearHeaderCommon Header)
+		public override void DecodePixels(ImGearRasterPage Page, EndianStream IOStream, FormatInfoBase Header)
 		{
 			JpmHeader TheHeader = (JpmHeader)Header;
 
@@ -214,8 +214,8 @@ namespace ImageGear.Jpeg2KInterop
 				{
 					ImGearMetadataTree MDTree = (ImGearMetadataTree)MD;
 
-					if (MDTree.Format == ImGearMetadataFormats.imGearMetadataFormatMJ2 &&
-						MDTree.Tag == (long)ImGearMetadataFormats.imGearMetadataFormatMJ2)
+					if (MDTree.Format == ImGearMetadataFormats.ImGearMJ2 &&
+						MDTree.Tag == (long)ImGearMetadataFormats.ImGearMJ2)
 					{
 						foreach (ImGearMetadataNode n in MDTree.Children)
 						{
@@ -225,7 +225,7 @@ namespace ImageGear.Jpeg2KInterop
 
 								// The first leaf of another metadata format ends the scan, so
 								// later leaves are not read even if they match.
-								if (mDataLeaf.Format != ImGearMetadataFormats.imGearMetadataFormatMJ2)
+								if (mDataLeaf.Format != ImGearMetadataFormats.ImGearMJ2)
 									break;
 								switch ((int)mDataLeaf.Tag)
 								{
@@ -247,7 +247,7 @@ namespace ImageGear.Jpeg2KInterop
 			return retVal;
 		}
 
-		public override SaveContext PrepareSavingParams(ImGearRasterPage Page, ImGearFormatOptions FrmtOptions,
+		public override ConversionResult PrepareSavingParams(ImGearRasterPage Page, FormatOptions FrmtOptions,
 						ImGearCompressions Compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
 			ArrayList SSDA = new ArrayList();
@@ -258,31 +258,31 @@ namespace ImageGear.Jpeg2KInterop
 			// grey, RGB and CMYK only.
 			if (jp2plgnWriteOptions.FileFormat == ImGearJPEG2KType.FILE_FORMAT)
 			{
-				SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.I, 1, 0,
+				SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.I, 1, 0,
 					new FormatIdHolder(IGMJ2FormatIDs.I_1)));
-				SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.I, 4, 0,
+				SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.I, 4, 0,
 					new FormatIdHolder(IGMJ2FormatIDs.I_4)));
-				SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.I, 8, 0,
+				SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.I, 8, 0,
 					new FormatIdHolder(IGMJ2FormatIDs.I_8)));
 			}
 
-			SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.Gy, 8, 0,
+			SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.Gy, 8, 0,
 				new FormatIdHolder(IGMJ2FormatIDs.Gy_8)));
-			SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.Gy, 16, 0,
+			SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.Gy, 16, 0,
 				new FormatIdHolder(IGMJ2FormatIDs.Gy_16)));
-			SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.RGB, 8, 0,
+			SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0,
 				new FormatIdHolder(IGMJ2FormatIDs.RGB_24)));
-			SSDA.Add(new SaveFormatEntry(ImGearColorSpaceIDs.CMYK, 8, 0,
+			SSDA.Add(new PixelFormat(ImGearColorSpaceIDs.CMYK, 8, 0,
 				new FormatIdHolder(IGMJ2FormatIDs.CMYK_32)));
 
-			SaveContext SP = SaveParamsBuilder.Build((ImGearPage)Page, SSDA, saveOptions, allocateBuffers);
+			ConversionResult SP = RasterConversion.PrepareForSave((ImGearPage)Page, SSDA, saveOptions, allocateBuffers);
 			// A null result means the page matches none of the listed layouts.
 			if (SP == null) // incompatible DIB
 				return null;
 
-			// Specific carries the FormatIdHolder of the matched entry, so every id listed above
+			// FormatData carries the FormatIdHolder of the matched entry, so every id listed above
 			// must also appear in this switch or saving fails.
-			FormatIdHolder JPEG2KSpecific = (FormatIdHolder)SP.Specific;
+			FormatIdHolder JPEG2KSpecific = (FormatIdHolder)SP.FormatData;
 			switch (JPEG2KSpecific.formatID)
 			{
 				case IGMJ2FormatIDs.I_1: break;
@@ -293,7 +293,7 @@ namespace ImageGear.Jpeg2KInterop
 				case IGMJ2FormatIDs.RGB_24: break;
 				case IGMJ2FormatIDs.CMYK_32: break;
 				default: // unsupported DIB
-					ImGearException.ThrowError(ImGearErrorCodes.IG_ERROR_NOT_SUPPORTED,
+					ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE,
 						"This DIB format cannot be saved.");
 					break;
 			}
@@ -301,12 +301,12 @@ namespace ImageGear.Jpeg2KInterop
 			return SP;
 		}
 
-		public override void WritePage(ImGearRasterPage Page, ByteStream IOStream, int PageNum, ImGearCompressions Compression,
-			ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, ImGearFormatOptions FrmtOptions)
+		public override void WritePage(ImGearRasterPage Page, EndianStream IOStream, int PageNum, ImGearCompressions Compression,
+			ImGearSavingModes SaveMode, ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
 		{
 			// The base call is expected to reach the override above; the context is disposed once
 			// the header has written the page.
-			using (SaveContext sprms = base.PrepareSavingParams(Page, FrmtOptions, Compression, SaveOptions))
+			using (ConversionResult sprms = base.GetSavingParams(Page, FrmtOptions, Compression, SaveOptions))
 			{
 				JpmOptions jp2plgnWriteOptions = (JpmOptions)FrmtOptions;
 				JpmHeader intHeader = new JpmHeader();
@@ -316,7 +316,7 @@ namespace ImageGear.Jpeg2KInterop
 		}
 
 		[StructLayout(LayoutKind.Sequential)]
-		internal partial class JpmOptions : ImGearFormatOptions
+		internal partial class JpmOptions : FormatOptions
 		{
 			public JpmOptions()
 			{
@@ -331,7 +331,7 @@ namespace ImageGear.Jpeg2KInterop
 			}
 		}
 
-		private partial class JpmHeader : ImGearHeaderCommon
+		private partial class JpmHeader : FormatInfoBase
 		{
 			public int CodestrMaxNum
 			{

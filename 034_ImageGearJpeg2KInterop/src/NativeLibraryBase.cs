@@ -5,7 +5,7 @@ namespace ImageGear.Jpeg2KInterop
     /// <summary>
     /// Summary description for NativeLibraryBase.
     /// </summary>
-    internal class NativeLibraryBase
+    internal partial class NativeLibraryBase
     {
         // external
         protected const string DllName = "igjpeg2k17nu.dll";

@@ -1,5 +1,5 @@
 using System;
-using b;
+using App.Metadata;
 
 namespace ImageGear.Jpeg2KInterop
 {
@@ -20,7 +20,7 @@ namespace ImageGear.Jpeg2KInterop
         /// </summary>
         private bool disposed;
         // Dll Version static initializer
-        internal static NativeLibrary Library = new NativeLibrary("igjpeg2k17nu.dll", "17.0.0.0");
+        internal static LibraryLoader Library = new LibraryLoader("igjpeg2k17nu.dll", "17.0.0.0");
 
         /// <summary>
         /// Binds to the same DLL name as Library below, so the version exported here comes from the
@@ -98,7 +98,7 @@ namespace ImageGear.Jpeg2KInterop
         {
             // Every construction failure is reported as cCantInitializeDll carrying only the
             // original message; the original exception type is lost.
-            ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.cCantInitializeDll, e.Message);
+            ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.CANT_LOAD_LIBRARY, e.Message);
         }
     } // class NativeResource2
 } // namespace ImageGear.Jpeg2KInterop

@@ -1,5 +1,5 @@
 using System;
-using b;
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Formats.JPEG2K;
@@ -13,7 +13,7 @@ namespace ImageGear.Jpeg2KInterop
     internal class NetSource : NativeResource2
     {
         // private data
-        private ByteStream sourceStream;
+        private EndianStream sourceStream;
 
         /// <summary>
         /// The delegates are held in fields for the object's lifetime so the garbage collector does
@@ -46,7 +46,7 @@ namespace ImageGear.Jpeg2KInterop
         /// The constructor
         /// </summary>
         /// <param name="IOStream"></param>
-        public NetSource(ByteStream IOStream, ImGearMetadataTree metadata, ImGearMetadataFormats sourceFormat)
+        public NetSource(EndianStream IOStream, ImGearMetadataTree metadata, ImGearMetadataFormats sourceFormat)
             : base()
         {
             try
@@ -115,15 +115,15 @@ namespace ImageGear.Jpeg2KInterop
         //HRESULT palette_callback ( int nEntriesQty, ig_dib_rgbquad* pBuffer );
         private int OnPalette(Int32 EntriesQty, System.IntPtr pBuffer)
         {
-            // The entry size comes from eg.b. With zero entries, or a null pointer, the bytes stay
+            // The entry size is PaletteHelper.QuadSize (B, G, R, reserved). With zero entries, or a null pointer, the bytes stay
             // zero and an empty or all-zero palette is produced.
-            byte[] tBytes = new byte[EntriesQty * eg.b];
+            byte[] tBytes = new byte[EntriesQty * PaletteHelper.QuadSize];
             if (pBuffer != System.IntPtr.Zero && EntriesQty > 0)
             {
                 System.Runtime.InteropServices.Marshal.Copy(pBuffer, tBytes, 0, tBytes.Length);
             }
             palette = new ImGearRGBQuad[EntriesQty];
-            eg.a(palette, tBytes, 0);
+            PaletteHelper.ReadPalette(palette, tBytes, 0);
             // The return value is always -1, whatever was copied.
             return -1;
         } // NetSource.palette_callback
@@ -144,15 +144,15 @@ namespace ImageGear.Jpeg2KInterop
                 ImGearNativeDataTypes natValue = (ImGearNativeDataTypes)k;
                 switch (natValue)
                 {
-                    case ImGearNativeDataTypes.cByte:
+                    case ImGearNativeDataTypes.UINT8:
                         byte[] m_array1 = new byte[i];
                         if (h != System.IntPtr.Zero && i > 0)
                         {
                             System.Runtime.InteropServices.Marshal.Copy(h, m_array1, 0, i);
                         }
-                        // Byte data is wrapped through ep.a; every other type is copied as i
+                        // Byte data is kept as the byte array; every other type is copied as i
                         // 32-bit integers, so i counts elements, not bytes, on that path.
-                        metadataTree.Children.Add(new ImGearMetadataLeaf(metadataFormat, (int)g, ep.a(i, m_array1, 0), ImGearNativeDataTypes.cByte, true));
+                        metadataTree.Children.Add(new ImGearMetadataLeaf(metadataFormat, (int)g, m_array1, ImGearNativeDataTypes.UINT8, true));
                         break;
                     default:
                         int[] m_array2 = new int[i];
@@ -177,7 +177,7 @@ namespace ImageGear.Jpeg2KInterop
             try
             {
                 // read them in, and return it via pBuffer
-                byte[] m_buffer = sourceStream.c(m_bytesToCopy);
+                byte[] m_buffer = sourceStream.ReadBytes(m_bytesToCopy);
 
                 // copy them over
                 if (pBuffer != System.IntPtr.Zero && m_bytesToCopy > 0)
@@ -227,20 +227,20 @@ namespace ImageGear.Jpeg2KInterop
         private bool OnSeek(long Offset, int Flag)
         {
             bool m_ok = true;
-            IGSeekOrigin m_origin = IGSeekOrigin.cBeginning;
+            IGSeekOrigin m_origin = IGSeekOrigin.BEGIN;
 
             // Flags 0, 1 and 2 map to begin, current and end; any other value falls back to
             // seeking from the beginning.
             switch (Flag)
             {
                 case 0:
-                    m_origin = IGSeekOrigin.cBeginning;
+                    m_origin = IGSeekOrigin.BEGIN;
                     break;
                 case 1:
-                    m_origin = IGSeekOrigin.cCurrent;
+                    m_origin = IGSeekOrigin.CURRENT;
                     break;
                 case 2:
-                    m_origin = IGSeekOrigin.cEnd;
+                    m_origin = IGSeekOrigin.END;
                     break;
             }
 

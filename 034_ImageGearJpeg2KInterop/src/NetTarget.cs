@@ -1,5 +1,5 @@
 using System;
-using b;
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Formats.JPEG2K;
@@ -12,7 +12,7 @@ namespace ImageGear.Jpeg2KInterop
     internal partial class NetTarget : NativeResource2
     {
         // private data
-        private ByteStream targetStream;
+        private EndianStream targetStream;
 
         /// <summary>
         /// The delegates are stored for the lifetime of the native target so their function
@@ -22,7 +22,7 @@ namespace ImageGear.Jpeg2KInterop
         private ReadRowCallback readRowCallback;
         private ImGearRasterPage page;
         private Int32 rasterNumber;
-        private c.SaveContext saveContext;
+        private Codecs.ConversionResult saveContext;
         private byte[] pixelData;
 
         [System.Runtime.InteropServices.DllImport("igjpeg2k17nu.dll", EntryPoint = "create_ig_net_target")]
@@ -32,8 +32,8 @@ namespace ImageGear.Jpeg2KInterop
 
         // class construction
 
-        public NetTarget(ByteStream IOStream, ref ImGearRasterPage Page, Int32 RastNum,
-                  IGNETDIBInfo DIBInfo, Int32[] ChannelDepths, ref c.SaveContext ConvInfo,
+        public NetTarget(EndianStream IOStream, ref ImGearRasterPage Page, Int32 RastNum,
+                  IGNETDIBInfo DIBInfo, Int32[] ChannelDepths, ref Codecs.ConversionResult ConvInfo,
                   IGNETPalette[] palette, ref byte[] pixelData)
             : base()
         {
@@ -88,7 +88,7 @@ namespace ImageGear.Jpeg2KInterop
                 // Each chunk is copied into a fresh managed array and flushed right away.
                 System.Runtime.InteropServices.Marshal.Copy(pBuffer, m_buffer, 0, BytesToWrite);
 
-                targetStream.d(m_buffer);
+                targetStream.WriteBytes(m_buffer);
                 targetStream.Flush();
             }
             catch (System.Exception /* throwaway */)

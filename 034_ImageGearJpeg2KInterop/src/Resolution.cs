@@ -53,7 +53,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -68,7 +68,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -90,7 +90,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
             return subband;
         }
@@ -112,7 +112,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
             return kduDims;
         }

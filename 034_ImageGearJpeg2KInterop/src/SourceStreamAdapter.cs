@@ -1,6 +1,7 @@
 using System;
 using System.Runtime.InteropServices;
 using ImageGear.Core;
+using App.Metadata;
 
 namespace ImageGear.Jpeg2KInterop
 {
@@ -61,7 +62,7 @@ namespace ImageGear.Jpeg2KInterop
         static private extern void fnDeleteCKduSourceStream(IntPtr pStream);
 
 
-        private b.ByteStream IStream;
+        private EndianStream IStream;
 
 
         /*****************************************************************************/
@@ -88,7 +89,7 @@ namespace ImageGear.Jpeg2KInterop
             try 
             {
                 //read from stream
-                Byte[] arraybytes = this.IStream.ReadN(IntBytesToRead);
+                Byte[] arraybytes = this.IStream.ReadBytes(IntBytesToRead);
                 //if present copy data from arraybytes to pBuffer
                 if (pBuffer != IntPtr.Zero && IntBytesToRead > 0)
                     System.Runtime.InteropServices.Marshal.Copy(arraybytes, 0, pBuffer, IntBytesToRead);
@@ -120,26 +121,26 @@ namespace ImageGear.Jpeg2KInterop
             bool Ret = true;
             // An origin code outside the three constants is left as Begin, so the offset is then
             // treated as absolute.
-            IGSeekOrigin ImGearStreamOrigin = IGSeekOrigin.Begin;
+            IGSeekOrigin ImGearStreamOrigin = IGSeekOrigin.BEGIN;
 
             //Convert native seek origins to ImGear ones.
             switch (SeekOrigin)
             {
                 case IG_JPEG2K_SEEK_SET:
-                    ImGearStreamOrigin = IGSeekOrigin.Begin;
+                    ImGearStreamOrigin = IGSeekOrigin.BEGIN;
                     break;
                 case IG_JPEG2K_SEEK_CUR:
-                    ImGearStreamOrigin = IGSeekOrigin.Current;
+                    ImGearStreamOrigin = IGSeekOrigin.CURRENT;
                     break;
                 case IG_JPEG2K_SEEK_END:
-                    ImGearStreamOrigin = IGSeekOrigin.End;
+                    ImGearStreamOrigin = IGSeekOrigin.END;
                     break;
             }
 
             //Find position.
             try
             {
-                // A seek past the end is reported as success or failure by the ByteStream alone;
+                // A seek past the end is reported as success or failure by the EndianStream alone;
                 // no range check is made here.
                 IStream.Seek(StreamOffset, ImGearStreamOrigin);
             }
@@ -171,13 +172,13 @@ namespace ImageGear.Jpeg2KInterop
         /// </summary>
         /// <param name="IOStream">IO stream associated with this JP2 family source.</param>
         /*****************************************************************************/
-        public SourceStreamAdapter(b.ByteStream IOStream)
+        public SourceStreamAdapter(EndianStream IOStream)
         {
             // The stream is stored before the delegates are created, so callbacks made during
             // native creation already have a stream to use.
             try
             {
-                // The adapter does not take ownership of the ByteStream; its lifetime is managed
+                // The adapter does not take ownership of the EndianStream; its lifetime is managed
                 // by the caller.
                 IStream = IOStream;
                 
@@ -199,7 +200,7 @@ namespace ImageGear.Jpeg2KInterop
             {
                 // If ProcessException returns, NativeObject may be unset while the delegate fields
                 // are already assigned.
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 

@@ -58,7 +58,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -73,7 +73,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -93,7 +93,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
             return kduDims;
         }
@@ -118,7 +118,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
             return block;
         }
@@ -138,7 +138,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
     }

@@ -116,7 +116,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -147,7 +147,7 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (Exception exception)
                 {
-                    this.ProcessException(exception);
+                    this.CheckException(exception);
                 }
                 return nComponents;
             }
@@ -172,7 +172,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
 
             }
             return component;
@@ -194,7 +194,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -257,7 +257,7 @@ namespace ImageGear.Jpeg2KInterop
             {
                 // On failure TargetData may be partly written, since the native call writes
                 // straight into it.
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -297,7 +297,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -335,7 +335,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
 
         }
@@ -376,7 +376,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
 
         }

@@ -66,7 +66,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -82,7 +82,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
             }
         }
 
@@ -107,7 +107,7 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (Exception exception)
                 {
-                    this.ProcessException(exception);
+                    this.CheckException(exception);
                 }
                 return Num;
             }
@@ -132,7 +132,7 @@ namespace ImageGear.Jpeg2KInterop
                 }
                 catch (Exception exception)
                 {
-                    this.ProcessException(exception);
+                    this.CheckException(exception);
                 }
                 return isReversible;
             }
@@ -155,7 +155,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
 
             }
             return resolution;
@@ -181,7 +181,7 @@ namespace ImageGear.Jpeg2KInterop
             }
             catch (Exception exception)
             {
-                this.ProcessException(exception);
+                this.CheckException(exception);
 
             }
             return resolution;

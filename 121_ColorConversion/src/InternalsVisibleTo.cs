@@ -10,3 +10,6 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("ImageGear.Formats.JPEG2K")]
 [assembly: InternalsVisibleTo("ImageGear.Formats.Advanced")]
 [assembly: InternalsVisibleTo("ImageGear.Vector")]
+// The JPEG 2000 interop (part 034) and the extra raster formats (part 023) are format modules on this core.
+[assembly: InternalsVisibleTo("ImageGear.Jpeg2KInterop")]
+[assembly: InternalsVisibleTo("ImageFormats")]

@@ -1,8 +1,6 @@
 // Written for the build from its callers (ImGearJPEG2K.CreateJPXFormat): hands over the JPX format
-// object. That object is part 034's JpxFormat (ImageGear.Jpeg2KInterop, over the native JPEG 2000
-// library igjpeg2k17nu.dll), written against another version of the core and not built yet; until it
-// is joined, no format is handed over. CreateJPXFormat reaches this only past the licence check.
-using ImageGear.Core;
+// object, part 034's JpxFormat (ImageGear.Jpeg2KInterop, over the native JPEG 2000 library
+// igjpeg2k17nu.dll). CreateJPXFormat reaches this only past the licence check.
 using ImageGear.Formats;
 
 namespace Grades
@@ -11,8 +9,7 @@ namespace Grades
     {
         internal static IImGearFormat IMB()
         {
-            ImGearException.ThrowError(ImGearErrorCodes.CANT_LOAD_LIBRARY, "JPX format (part 034) is not joined.");
-            return null;
+            return ImageGear.Jpeg2KInterop.JpxFormat.Create();
         }
     }
 }

@@ -54,5 +54,8 @@ namespace ImageGear.Formats
         // only their uniqueness matters.
         EMF = 44,
         WMF = 45,
+        // Formats of the extra raster codecs (part 023) that the list above does not name; new
+        // values, only their uniqueness matters (taken from 2301 up so that other additions do not meet them).
+        IRC = 2301,
     }
 }

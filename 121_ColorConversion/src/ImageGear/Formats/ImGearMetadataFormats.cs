@@ -98,5 +98,7 @@ namespace ImageGear.Formats
         ImGearXPM = (int)ImGearFormats.XPM,
         ImGearXPS = 1044,
         ImGearXWD = (int)ImGearFormats.XWD,
+        // Named by the extra raster formats (part 023).
+        ImGearSGI = (int)ImGearFormats.SGI,
     }
 }

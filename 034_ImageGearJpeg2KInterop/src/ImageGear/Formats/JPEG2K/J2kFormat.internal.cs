@@ -1,7 +1,7 @@
 using System;
 using System.Collections;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Formats.JPEG2K;
@@ -116,7 +116,7 @@ namespace ImageGear.Jpeg2KInterop
     /// <summary>
     /// Summary description for JpxFormat.
     /// </summary>
-    internal partial class JpxFormat : FormatBase
+    internal partial class JpxFormat : RasterFormatBase
     {
         // static creator
         public static IImGearFormat Create()
@@ -128,13 +128,13 @@ namespace ImageGear.Jpeg2KInterop
         public JpxFormat()
             : base()
         {
-            p();
-            r();
+            Initialize();
+            ClearError();
         }
 
         // FormatBase
 
-        public override bool CanBeDetected(ByteStream IOStream)
+        public override bool CanBeDetected(EndianStream IOStream)
         {
             bool m_result = false;
             // Verify it is at least long enough to hold the JP2 header
@@ -143,7 +143,7 @@ namespace ImageGear.Jpeg2KInterop
                 // 23 bytes is the minimum length needed, since the check reads up to header[22].
                 if (IOStream.Length >= 23)
                 {
-                    byte[] header = IOStream.c(23);
+                    byte[] header = IOStream.ReadBytes(23);
                     // This checks the box type at bytes 4 to 7 and the brand at bytes 20 to 22.
                     // Any read failure is caught below and means not detected.
                     if (header[4] == 0x6a &&
@@ -167,7 +167,7 @@ namespace ImageGear.Jpeg2KInterop
             return m_result;
         } // JpxFormat.CanBeDetected
 
-        public override Int32 GetPageCount(ByteStream IOStream, __n5feceb66ffc86f38d952786c FrmtOptions)
+        public override Int32 GetPageCount(EndianStream IOStream, Codecs.FormatOptions FrmtOptions)
         {
             FormatOptions m_opts = (FormatOptions)FrmtOptions;
 
@@ -178,8 +178,8 @@ namespace ImageGear.Jpeg2KInterop
                 );
 
             // A null metadata tree makes OnMetadata ignore metadata while the pages are counted.
-            var codestream = new NetSource(IOStream, null, ImGearMetadataFormats.cJPEG2K);
-            int m_pageCount = NativeLibraryBase.a(codestream.NativeObject, ref codestreamOpts);
+            var codestream = new NetSource(IOStream, null, ImGearMetadataFormats.ImGearJPX);
+            int m_pageCount = NativeLibraryBase.JPEG2K_GetPageCount(codestream.NativeObject, ref codestreamOpts);
             // Dispose is skipped if the native call throws, and the finalizer frees the handle
             // later.
             codestream.Dispose();
@@ -187,16 +187,16 @@ namespace ImageGear.Jpeg2KInterop
             return m_pageCount;
         } // JpxFormat.GetPageCount
 
-        public override __n4e07408562bedb8b60ce05c1 DecodeHeader(ByteStream IOStream, Int32 PageNum, bool ReadMetaData, __n5feceb66ffc86f38d952786c FrmtOptions)
+        public override FormatInfoBase DecodeHeader(EndianStream IOStream, Int32 PageNum, bool ReadMetaData, Codecs.FormatOptions FrmtOptions)
         {
             FormatOptions m_opts = (FormatOptions)FrmtOptions;
             PageHeader m_Header = new PageHeader();
-            m_Header.a(new ImGearMetadataTree(ImGearMetadataFormats.cJPEG2K, (int)ImGearMetadataFormats.cJPEG2K));
+            m_Header.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearJPX, (int)ImGearMetadataFormats.ImGearJPX);
 
             try
             {
                 // create the object
-                var codestream = new NetSource(IOStream, m_Header.a(), ImGearMetadataFormats.cJPEG2K);
+                var codestream = new NetSource(IOStream, m_Header.Metadata, ImGearMetadataFormats.ImGearJPX);
 
                 var codestreamOpts = new NetCompatibleParams(
                     m_opts, 
@@ -212,7 +212,7 @@ namespace ImageGear.Jpeg2KInterop
                 // The native outputs are mapped positionally: pnum is bits per pixel, clayers the
                 // component count, cprecs the width and cblks the height.
                 int pnum, codestrQty, lblocks, cprecs, cblks, cother, clayers;
-                NativeLibraryBase.a(codestream.NativeObject, ref codestreamOpts, PageNum, out pnum, out codestrQty, out lblocks, out cprecs, out cblks, out cother, out clayers);
+                NativeLibraryBase.JPEG2K_GetPageInfoEx(codestream.NativeObject, ref codestreamOpts, PageNum, out pnum, out codestrQty, out lblocks, out cprecs, out cblks, out cother, out clayers);
  
                 // stash for later on
                 m_Header.Bpp = pnum;
@@ -221,7 +221,7 @@ namespace ImageGear.Jpeg2KInterop
                 m_Header.Height = cblks;
 
                 // get our bitmap scanlines
-                int scanLength = PixelCopier.a(pnum, clayers, cprecs);
+                int scanLength = PixelCopier.GetImageStride(pnum, clayers, cprecs);
                 // checked makes an oversized height times scan length throw instead of wrapping.
                 // For example, 1000 rows of 3000 bytes gives 3,000,000 bytes.
                 m_Header.RawBits = new byte[checked(cblks * scanLength)];
@@ -230,11 +230,11 @@ namespace ImageGear.Jpeg2KInterop
                 codestream.SetPixelBuffer(m_Header.RawBits, scanLength);
                 // The palette is filled during this decode through OnPalette, so it is read only
                 // afterwards.
-                NativeLibraryBase.a(codestream.NativeObject, ref codestreamOpts, PageNum, 0);
+                NativeLibraryBase.JPEG2K_Free(codestream.NativeObject, ref codestreamOpts, PageNum, 0);
 
                 if (codestream.Palette != null)
                 {
-                    m_Header.a(codestream.Palette);
+                    m_Header.Palette = codestream.Palette;
                 }
 
                 // cleanup
@@ -244,8 +244,8 @@ namespace ImageGear.Jpeg2KInterop
                 {
                     // natCompr is never updated from the file, so this tag is always recorded as
                     // LOSSY, and filtering is always 0.
-                    m_Header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.cJPEG2KFormat, (int)ImGearJPXTagIDs.cCompression, (uint)natCompr, ImGearNativeDataTypes.cUInt32, true));
-                    m_Header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.cJPEG2KFormat, (int)ImGearJPXTagIDs.cFiltering, (UInt32)0, ImGearNativeDataTypes.cUInt32, true));
+                    m_Header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearJPX, (int)ImGearJPXTagIDs.cCompression, (uint)natCompr, ImGearNativeDataTypes.UINT32, true));
+                    m_Header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearJPX, (int)ImGearJPXTagIDs.cFiltering, (UInt32)0, ImGearNativeDataTypes.UINT32, true));
                 }
             }
             catch (ImGearException exc)
@@ -257,12 +257,12 @@ namespace ImageGear.Jpeg2KInterop
             return m_Header;
         } // JpxFormat.DecodeHeader
 
-        public override ImGearRasterPage CreatePage(__n4e07408562bedb8b60ce05c1 Header)
+        public override ImGearRasterPage CreatePage(FormatInfoBase Header)
         {
             int[] m_sampleDepths = null;
             ImGearRasterPage m_Page = null;
             PageHeader m_Header = (PageHeader)Header;
-            ImGearColorSpaceIDs m_colorSpaceID = ImGearColorSpaceIDs.cRGB;
+            ImGearColorSpaceIDs m_colorSpaceID = ImGearColorSpaceIDs.RGB;
 
             // Can JPX not have fewer than 3 components?
             if (m_Header.Cps == 1)
@@ -271,48 +271,48 @@ namespace ImageGear.Jpeg2KInterop
                 {
                     m_sampleDepths = new Int32[1];
                     m_sampleDepths[0] = m_Header.Bpp;
-                    m_colorSpaceID = ImGearColorSpaceIDs.cMonochrome;
+                    m_colorSpaceID = ImGearColorSpaceIDs.Indexed;
                 }
                 else if (m_Header.Bpp <= 4)
                 {
                     m_sampleDepths = new Int32[1];
                     m_sampleDepths[0] = m_Header.Bpp;
-                    m_colorSpaceID = ImGearColorSpaceIDs.cMonochrome;
+                    m_colorSpaceID = ImGearColorSpaceIDs.Indexed;
                 }
                 else if (m_Header.Bpp <= 8)
                 {
                     m_sampleDepths = new Int32[1];
                     m_sampleDepths[0] = m_Header.Bpp;
 
-                    // A one-component 5 to 8 bit image is treated as monochrome when a.() is not
-                    // null, and as grayscale otherwise.
-                    if (m_Header.a() != null)
+                    // A one-component 5 to 8 bit image is treated as indexed when the decoder handed a
+                    // palette, and as grayscale otherwise.
+                    if (m_Header.Palette != null)
                     {
-                        m_colorSpaceID = ImGearColorSpaceIDs.cMonochrome;
+                        m_colorSpaceID = ImGearColorSpaceIDs.Indexed;
                     }
                     else
                     {
-                        m_colorSpaceID = ImGearColorSpaceIDs.cGrayscale;
+                        m_colorSpaceID = ImGearColorSpaceIDs.Grayscale;
                     }
                 }
                 else if (m_Header.Bpp <= 16)
                 {
                     m_sampleDepths = new Int32[1];
                     m_sampleDepths[0] = m_Header.Bpp;
-                    m_colorSpaceID = ImGearColorSpaceIDs.cGrayscale;
+                    m_colorSpaceID = ImGearColorSpaceIDs.Grayscale;
                 }
             }
             else if (m_Header.Cps == 3)
             {
                 m_sampleDepths = new Int32[3];
                 m_sampleDepths[0] = m_sampleDepths[1] = m_sampleDepths[2] = 8;
-                m_colorSpaceID = ImGearColorSpaceIDs.cRGB;
+                m_colorSpaceID = ImGearColorSpaceIDs.RGB;
             }
             else if (m_Header.Cps == 4)
             {
                 m_sampleDepths = new Int32[4];
                 m_sampleDepths[0] = m_sampleDepths[1] = m_sampleDepths[2] = m_sampleDepths[3] = 8;
-                m_colorSpaceID = ImGearColorSpaceIDs.cCMYK;
+                m_colorSpaceID = ImGearColorSpaceIDs.CMYK;
             }
 
             // For component counts other than 1, 3 or 4, or depths over 16, the sample depths stay
@@ -322,17 +322,17 @@ namespace ImageGear.Jpeg2KInterop
                                           m_sampleDepths, false);
 
             // Resolution is treated as per-centimetre with denominator 1.
-            m_Page.DIB.ImageResolution = new ImGearResolution(m_Header.ResolutionX, 1, m_Header.ResolutionY, 1, ImGearResolutionUnits.cCentimeter);
+            m_Page.DIB.ImageResolution = new ImGearResolution(m_Header.ResolutionX, 1, m_Header.ResolutionY, 1, ImGearResolutionUnits.CENTIMETERS);
 
-            m_Page.Metadata.Child = m_Header.a();
+            m_Page.Metadata.Child = m_Header.Metadata;
 
             return m_Page;
         } // JpxFormat.CreatePage
 
-        public override void DecodePixels(ImGearRasterPage Page, ByteStream IOStream, __n4e07408562bedb8b60ce05c1 Header)
+        public override void DecodePixels(ImGearRasterPage Page, EndianStream IOStream, FormatInfoBase Header)
         {
             PageHeader m_Header = (PageHeader)Header;
-            PixelCopier.a(Page.DIB, m_Header.RawBits, m_Header.Bpp);
+            PixelCopier.DecompressDataToDIB(Page.DIB, m_Header.RawBits, m_Header.Bpp);
         } // JpxFormat.DecodePixels
 
         private MetadataInfo CreateMetadataInfo(ImGearRasterPage Page)
@@ -343,8 +343,8 @@ namespace ImageGear.Jpeg2KInterop
             if (tNode != null && tNode is ImGearMetadataTree)
             {
                 ImGearMetadataTree tTree = (ImGearMetadataTree)tNode;
-                if (tTree.Format == ImGearMetadataFormats.cJPEG2K &&
-                    tTree.Tag == (int)ImGearMetadataFormats.cJPEG2K)
+                if (tTree.Format == ImGearMetadataFormats.ImGearJPX &&
+                    tTree.Tag == (int)ImGearMetadataFormats.ImGearJPX)
                 {
                     foreach (ImGearMetadataNode i in tTree.Children)
                     {
@@ -353,7 +353,7 @@ namespace ImageGear.Jpeg2KInterop
                             ImGearMetadataLeaf z = (ImGearMetadataLeaf)i;
                             // The loop stops at the first leaf of a different format, so later
                             // JPEG2K leaves are skipped.
-                            if (z.Format == ImGearMetadataFormats.cJPEG2K)
+                            if (z.Format == ImGearMetadataFormats.ImGearJPX)
                             {
                                 switch ((ImGearJPXTagIDs)z.Tag)
                                 {
@@ -377,8 +377,8 @@ namespace ImageGear.Jpeg2KInterop
             return tMetadata;
         } // JpxFormat.CreateMetadataInfo
 
-        public override SaveContext PrepareSavingParams(
-            ImGearRasterPage Page, __n5feceb66ffc86f38d952786c FrmtOptions,
+        public override ConversionResult PrepareSavingParams(
+            ImGearRasterPage Page, Codecs.FormatOptions FrmtOptions,
             ImGearCompressions Compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
             // convert formats into gigantic JPEG2K lookup table
@@ -390,17 +390,17 @@ namespace ImageGear.Jpeg2KInterop
             if (m_opts.eJPEG2KFormat == ImGearJPEG2KType.FILE_FORMAT)
             {
                 // order: monochrome, grayscale, rgb
-                m_matrix.Add(new SaveFormatEntry(ImGearColorSpaceIDs.cMonochrome, 1, 0, new FormatIdHolder(IGJPXFormatIDs.I_1)));
-                m_matrix.Add(new SaveFormatEntry(ImGearColorSpaceIDs.cMonochrome, 4, 0, new FormatIdHolder(IGJPXFormatIDs.I_4)));
-                m_matrix.Add(new SaveFormatEntry(ImGearColorSpaceIDs.cMonochrome, 8, 0, new FormatIdHolder(IGJPXFormatIDs.I_8)));
+                m_matrix.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, new FormatIdHolder(IGJPXFormatIDs.I_1)));
+                m_matrix.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 4, 0, new FormatIdHolder(IGJPXFormatIDs.I_4)));
+                m_matrix.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 8, 0, new FormatIdHolder(IGJPXFormatIDs.I_8)));
             }
 
-            m_matrix.Add(new SaveFormatEntry(ImGearColorSpaceIDs.cGrayscale, 8, 0, new FormatIdHolder(IGJPXFormatIDs.Gy_8)));
-            m_matrix.Add(new SaveFormatEntry(ImGearColorSpaceIDs.cGrayscale, 16, 0, new FormatIdHolder(IGJPXFormatIDs.Gy_16)));
-            m_matrix.Add(new SaveFormatEntry(ImGearColorSpaceIDs.cRGB, 8, 0, new FormatIdHolder(IGJPXFormatIDs.RGB_24)));
-            m_matrix.Add(new SaveFormatEntry(ImGearColorSpaceIDs.cCMYK, 8, 0, new FormatIdHolder(IGJPXFormatIDs.CMYK_32)));
+            m_matrix.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 8, 0, new FormatIdHolder(IGJPXFormatIDs.Gy_8)));
+            m_matrix.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 16, 0, new FormatIdHolder(IGJPXFormatIDs.Gy_16)));
+            m_matrix.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, new FormatIdHolder(IGJPXFormatIDs.RGB_24)));
+            m_matrix.Add(new PixelFormat(ImGearColorSpaceIDs.CMYK, 8, 0, new FormatIdHolder(IGJPXFormatIDs.CMYK_32)));
 
-            SaveContext m_params = SaveParamsBuilder.a(Page, m_matrix, saveOptions, allocateBuffers);
+            ConversionResult m_params = RasterConversion.PrepareForSave(Page, m_matrix, saveOptions, allocateBuffers);
 
             // check return val for NULL
             if (m_params == null)
@@ -410,7 +410,7 @@ namespace ImageGear.Jpeg2KInterop
                 return null;
             }
 
-            FormatIdHolder m_jpxParams = (FormatIdHolder)m_params.a;
+            FormatIdHolder m_jpxParams = (FormatIdHolder)m_params.FormatData;
 
             switch (m_jpxParams.FormatId)
             {
@@ -424,7 +424,7 @@ namespace ImageGear.Jpeg2KInterop
                     break;
                 default:
                     // Any format ID outside the table is rejected here.
-                    ImGearException.ThrowError(ImGearErrorCodes.cIncompatibleSetOfParameters, "This DIB format cannot be saved.");
+                    ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "This DIB format cannot be saved.");
                     break;
             }
 
@@ -432,16 +432,16 @@ namespace ImageGear.Jpeg2KInterop
         } // JpxFormat.PrepareSavingParams
 
         public override void WritePage(
-            ImGearRasterPage Page, ByteStream IOStream, Int32 PageNum, ImGearCompressions Compression,
-            ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, __n5feceb66ffc86f38d952786c FrmtOptions)
+            ImGearRasterPage Page, EndianStream IOStream, Int32 PageNum, ImGearCompressions Compression,
+            ImGearSavingModes SaveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions FrmtOptions)
         {
-            using (SaveContext m_params = base.a(Page, FrmtOptions, Compression, saveOptions))
+            using (ConversionResult m_params = base.GetSavingParams(Page, FrmtOptions, Compression, saveOptions))
             {
                 if (m_params == null)
                 {
-                    ImGearException.ThrowError(ImGearErrorCodes.cIncompatibleSetOfParameters
+                    ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE
                         , "The image is incompatible with the output format and/or compression."
-                        , (int)ImGearMetadataFormats.cJPEG2K
+                        , (int)ImGearMetadataFormats.ImGearJPX
                         , (int)Compression
                         );
                 }
@@ -465,7 +465,7 @@ namespace ImageGear.Jpeg2KInterop
 
         // JpxFormat.FormatOptions
         [System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)]
-        internal partial class FormatOptions : __n5feceb66ffc86f38d952786c
+        internal partial class FormatOptions : Codecs.FormatOptions
         {
             public FormatOptions()
             {
@@ -473,7 +473,7 @@ namespace ImageGear.Jpeg2KInterop
         } // JpxFormat.FormatOptions
 
         // JpxFormat.PageHeader
-        private partial class PageHeader : __n4e07408562bedb8b60ce05c1
+        private partial class PageHeader : FormatInfoBase
         {
             // properties
 
@@ -638,12 +638,12 @@ namespace ImageGear.Jpeg2KInterop
                 return k;
             } // JpxFormat.PageHeader.AlignDepths
 
-            // __n4e07408562bedb8b60ce05c1
+            // FormatInfoBase
             public override ImGearCompressions CommonCompression
             {
                 get
                 {
-                    return ImGearCompressions.cJPEG2000;
+                    return ImGearCompressions.JPEG2K;
                 }
             } // JpxFormat.PageHeader.CommonCompression
         } // JpxFormat.PageHeader
