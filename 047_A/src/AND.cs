@@ -5,7 +5,6 @@ using System.Text;
 using System.Text.RegularExpressions;
 using System.Xml;
 
-using SharpVectors.Dom.Css;
 using SharpVectors.Net;
 
 namespace A

@@ -3,7 +3,6 @@ using System.Text.RegularExpressions;
 using System.Xml;
 using System.Xml.XPath;
 
-using SharpVectors.Dom.Css;
 
 namespace A
 {

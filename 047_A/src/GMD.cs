@@ -3,7 +3,6 @@ using System.Xml;
 using System.Windows;
 using System.Windows.Media;
 
-using A.BPD;
 
 namespace A
 {

@@ -2,7 +2,6 @@ using System;
 using System.Xml;
 using System.Collections.Generic;
 using System.Windows;
-using A.BPD;
 
 namespace A
 {

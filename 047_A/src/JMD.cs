@@ -2,8 +2,6 @@ using System;
 using System.Diagnostics.CodeAnalysis;
 using System.Xml;
 
-using SharpVectors.Dom.Css;
-using SharpVectors.Dom.Stylesheets;
 
 namespace A
 {

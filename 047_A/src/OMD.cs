@@ -2,8 +2,6 @@ using System;
 using System.Globalization;
 using System.Xml;
 
-using SharpVectors.Dom.Css;
-using SharpVectors.Dom.Stylesheets;
 using SharpVectors.Dom.Svg;
 
 namespace A

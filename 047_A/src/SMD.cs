@@ -4,8 +4,6 @@ using System.Net;
 using System.Xml;
 using System.Xml.XPath;
 
-using SharpVectors.Dom.Css;
-using SharpVectors.Dom.Stylesheets;
 
 namespace A
 {

@@ -1,7 +1,5 @@
 using System.Xml;
 
-using SharpVectors.Dom.Css;
-using SharpVectors.Dom.Stylesheets;
 
 #pragma warning disable 1591
 

@@ -1,6 +1,5 @@
 namespace A
 {
-	using SharpVectors.Dom.Stylesheets;
 
 	/// <summary>
 	/// Path segment record that keeps its parsed data and source text.

@@ -13,3 +13,5 @@ using System.Runtime.CompilerServices;
 // The JPEG 2000 interop (part 034) and the extra raster formats (part 023) are format modules on this core.
 [assembly: InternalsVisibleTo("ImageGear.Jpeg2KInterop")]
 [assembly: InternalsVisibleTo("ImageFormats")]
+// The annotation (ART) module (parts 160/266).
+[assembly: InternalsVisibleTo("ImageGear.ART")]

@@ -5,7 +5,7 @@ using System;
 using System.Collections;
 using System.IO;
 
-using b;
+using App.Metadata;
 
 namespace ArtRendering
 {
@@ -32,11 +32,11 @@ namespace ArtRendering
 
 		public void LoadPages(ImGearARTPage iImGearARTPage, Stream stream, int nCount)
 		{
-			BinaryBuffer nRandomAccessStream = BinaryBuffer.a(stream);
+			EndianStream nRandomAccessStream = EndianStream.WrapStream(stream);
 			LoadPagesFromReader(iImGearARTPage, nRandomAccessStream, nCount);
 		}
 
-		internal void LoadPagesFromReader(ImGearARTPage iImGearARTPage, BinaryBuffer d3Stream, int nCount)
+		internal void LoadPagesFromReader(ImGearARTPage iImGearARTPage, EndianStream d3Stream, int nCount)
 		{
 			int i = 0;
 			PageContext idOfArtFileHeader = null;
@@ -58,7 +58,7 @@ namespace ArtRendering
 					for (i = 0; i < nCount; i++)
 					{
 						d3Stream.Seek((idOfArtFileHeader.e - 132),
-							       IGSeekOrigin.Current);
+							       IGSeekOrigin.CURRENT);
 						idOfArtFileHeader = PageContext.a(d3Stream);
 						if (!PageContext.a(idOfArtFileHeader))
 						{
@@ -80,7 +80,7 @@ namespace ArtRendering
 			}
 		}
 
-		internal void ReadBlocks(ImGearARTPage iImGearARTPage, BinaryBuffer d3Stream, int nPageDataSize,
+		internal void ReadBlocks(ImGearARTPage iImGearARTPage, EndianStream d3Stream, int nPageDataSize,
 							  PageContext idOfArtFileHeader, ImGearRasterPage iImGearRasterPage)
 		{
 			ART_NAMED_BLOCK stNamedBlock;
@@ -150,23 +150,23 @@ namespace ArtRendering
 
 				byte[] tempBuffer = null;
 				// Read in the Data Header
-				stDataHeader.dwDataType = (IGArtFileDataTypes)d3Stream.b9();
-				stDataHeader.dwDataSize = d3Stream.b9();
+				stDataHeader.dwDataType = (IGArtFileDataTypes)d3Stream.ReadInt32();
+				stDataHeader.dwDataSize = d3Stream.ReadInt32();
 
 				switch (stDataHeader.dwDataType)
 				{
 					case IGArtFileDataTypes.ART_DT_DEFAULT_NAMED_BLOCK:
 					case IGArtFileDataTypes.ART_DT_NAMED_BLOCK:
-						tempBuffer = d3Stream.c(8);
+						tempBuffer = d3Stream.ReadBytes(8);
 						stNamedBlock.szName = NameDecoder.a(8, tempBuffer, 0);
 						if (stNamedBlock.szName == "OiDib\0\0\0")
 							stNamedBlock.szName = "OiDIB\0\0\0";
 
-						stNamedBlock.dwBlockSize = (uint) (d3Stream.b9());
+						stNamedBlock.dwBlockSize = (uint) (d3Stream.ReadInt32());
 
 						if (stFileHeader.dwDataFormat == 0)
 						{
-							d3Stream.b9();
+							d3Stream.ReadInt32();
 						}
 
 						long blockStart = d3Stream.Position;
@@ -355,12 +355,12 @@ namespace ArtRendering
 
 
 							ImGearOrientation orientation;
-							orientation = new ImGearOrientation(ImGearOrientationModes.Simple);
+							orientation = new ImGearOrientation(ImGearOrientationModes.TOP_LEFT);
 
 							if ((restOrientation >= 0) && (restOrientation < 4))
 							{
 								while ((restOrientation--) > 0)
-									orientation.Rotate(ImGearRotationValues.Rotate90
+									orientation.Rotate(ImGearRotationValues.VALUE_90
 										);
 							}
 							
@@ -369,7 +369,7 @@ namespace ArtRendering
 
 							if (stNamedBlock.dwBlockSize > 4)
 								d3Stream.Seek((stNamedBlock.dwBlockSize - 4),
-									       IGSeekOrigin.Current);
+									       IGSeekOrigin.CURRENT);
 
 							bHasOrientationInForm = true;
 
@@ -429,7 +429,7 @@ namespace ArtRendering
 						}
 
 						d3Stream.Seek(blockStart + stNamedBlock.dwBlockSize,
-							     IGSeekOrigin.Begin);
+							     IGSeekOrigin.BEGIN);
 						break;
 
 					case IGArtFileDataTypes.ART_DT_MARK_ATTRIBUTE:
@@ -464,7 +464,7 @@ namespace ArtRendering
 		internal static void SetPageCount(Stream raStream, int nPages)
 		{
 			long fileStart = raStream.Position;
-			BinaryBuffer possiblePageMirror = BinaryBuffer.a(raStream);
+			EndianStream possiblePageMirror = EndianStream.WrapStream(raStream);
 			PageContext idOfArtFileHeader = null;
 
 			try
@@ -488,7 +488,7 @@ namespace ArtRendering
 		{
 			PageOffsetTable entPages = null;
 			long fileStart = raStream.Position;
-			BinaryBuffer possiblePageMirror = BinaryBuffer.a(raStream);
+			EndianStream possiblePageMirror = EndianStream.WrapStream(raStream);
 			PageContext idOfArtFileHeader = null;
 			int i = 0;
 
@@ -508,7 +508,7 @@ namespace ArtRendering
 					{
 						possiblePageMirror.Seek(
 							 (idOfArtFileHeader.e - 132),
-							 IGSeekOrigin.Current);
+							 IGSeekOrigin.CURRENT);
 
 						idOfArtFileHeader = PageContext.a(possiblePageMirror);
 						if (!PageContext.a(idOfArtFileHeader))
@@ -532,14 +532,14 @@ namespace ArtRendering
 
 		public void SavePage(ImGearARTPage iImGearARTPage, Stream raStream, int nPageCountSize, ImGearSavingModes nSavingMode, bool bSaveOrientation)
 		{
-			using (BinaryBuffer rasRandomAccessStream = BinaryBuffer.a(raStream))
+			using (EndianStream rasRandomAccessStream = EndianStream.WrapStream(raStream))
 			{
 				WritePage(iImGearARTPage, rasRandomAccessStream, nPageCountSize, nSavingMode, bSaveOrientation);
 			}
 		}
 
 
-		internal void WritePage(ImGearARTPage iImGearARTPage, BinaryBuffer rasRandomAccessStream,
+		internal void WritePage(ImGearARTPage iImGearARTPage, EndianStream rasRandomAccessStream,
 							    int nPageCountSize,
 							    ImGearSavingModes nSavingMode,
 							    bool bSaveOrientation)
@@ -559,13 +559,13 @@ namespace ArtRendering
 			// Save the Form Page Header
 			idOfArtFileHeader.e = (int) (lEndPos - fileStart);
 			idOfArtFileHeader.f = 1;
-			rasRandomAccessStream.Seek(fileStart, IGSeekOrigin.Begin);
+			rasRandomAccessStream.Seek(fileStart, IGSeekOrigin.BEGIN);
 			PageContext.a(idOfArtFileHeader, rasRandomAccessStream);
 
-			rasRandomAccessStream.Seek(lEndPos, IGSeekOrigin.Begin);
+			rasRandomAccessStream.Seek(lEndPos, IGSeekOrigin.BEGIN);
 		}
 
-		internal void WriteHeadersAndMarks(ImGearARTPage iImGearARTPage, BinaryBuffer stream,
+		internal void WriteHeadersAndMarks(ImGearARTPage iImGearARTPage, EndianStream stream,
 							    PageContext idOfArtFileHeader,
 							    bool bSaveOrientation)
 		{
@@ -582,12 +582,12 @@ namespace ArtRendering
 			// the art file header
 			stFileHeader = CreateFileHeader();
 
-			stream.be(stFileHeader.dwReserved);
-			stream.be(stFileHeader.dwDataFormat);
+			stream.WriteInt32(stFileHeader.dwReserved);
+			stream.WriteInt32(stFileHeader.dwDataFormat);
 
 			bApplyOrientation = ImGearART.CreateControlParams(ImGearARTControlParams.SAVE_ORIENTATION).boolValue;
 			bApplyOrientation = true;
-			int nOrientationValue = (int)ImGearOrientation.a(iImGearARTPage.Orientation.Value);
+			int nOrientationValue = (int)ImGearOrientation.ToRotation(iImGearARTPage.Orientation.Value);
 			if (!bApplyOrientation)
 				nOrientationValue = 0;
 				
@@ -613,8 +613,8 @@ namespace ArtRendering
 						}
 
 						stDataHeader = CreateDataHeader(index, markAttribute);
-						stream.be((int)stDataHeader.dwDataType);
-						stream.be(stDataHeader.dwDataSize);
+						stream.WriteInt32((int)stDataHeader.dwDataType);
+						stream.WriteInt32(stDataHeader.dwDataSize);
 
 						if ((bWangApplyCompatibility))
 						{
@@ -839,7 +839,7 @@ namespace ArtRendering
 				MarkEntry pGroupMark = new MarkEntry(pMark,
 										   ImGearARTCoordinatesType.IMAGE_COORD,
 										   ptr.b1());
-				iImGearARTPage.a(pGroupMark, ptr.r());
+				iImGearARTPage._addMark(pGroupMark, ptr.r());
 			}
 
 			return iMark;
@@ -852,9 +852,9 @@ namespace ArtRendering
 			long lSavedPosition = raStream.Position;
 			try
 			{
-				BinaryBuffer possiblePageMirror;
+				EndianStream possiblePageMirror;
 				PageContext idOfArtFileHeader = null;
-				possiblePageMirror = BinaryBuffer.a(raStream);
+				possiblePageMirror = EndianStream.WrapStream(raStream);
 
 				idOfArtFileHeader = PageContext.a(possiblePageMirror);
 				if (PageContext.a(idOfArtFileHeader))

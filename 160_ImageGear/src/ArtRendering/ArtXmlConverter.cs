@@ -38,7 +38,7 @@ internal class ArtXmlConverter
 						if (moXML != null)
 						{
 							mo = MarkEntryFromXml(moXML);
-							page.a(mo, group.Name);
+							page._addMark(mo, group.Name);
 						}
 					}
 				}
@@ -48,7 +48,7 @@ internal class ArtXmlConverter
 		// are already on the page when it is applied.
 		if (pageXML.ZOrder != null)
 		{
-			page.bw.o(pageXML.ZOrder);
+			page.m_order.ApplyOrder(pageXML.ZOrder);
 		}
 		// The stored integer is cast straight to ImGearOrientationModes without any range check.
 		page.Orientation = new ImGearOrientation((ImGearOrientationModes)pageXML.Orientation);
@@ -392,7 +392,7 @@ internal class ArtXmlConverter
 		// Column 1 stays 0 for every other kind of mark.
 		int[,] ids = new int[page.MarkCount,2];
 		int i = 0;
-		foreach (MarkEntry mo in page.bw)
+		foreach (MarkEntry mo in page.m_order)
 		{
 			ids[i, 0] = mo.markId;
 			if (mo.mark is ImGearARTImage)
@@ -411,7 +411,7 @@ internal class ArtXmlConverter
 		if (page.Bounds != null)
 			pageXML.Bounds = RectXmlFromRectangle(page.Bounds);
 		pageXML.Orientation = (int)page.Orientation.Value;
-		foreach (MarkEntry mo in page.bw)
+		foreach (MarkEntry mo in page.m_order)
 		{
 			// ZOrder lists mark ids in page order, each followed by ';'. Ids 3, 7 and 12 give
 			// "3;7;12;". A page with no marks leaves ZOrder null, and loading then skips the

@@ -1,15 +1,15 @@
 using System;
 using ImageGear.Core;
 using ImageGear.Display;
-using b;
+using App.Metadata;
 
 namespace ArtRendering
 {
 	internal abstract class CoordinateMapper
 	{
-		protected ConversionContext context;
+		protected App.Metadata.IGraphicsTarget context;
 
-		public CoordinateMapper(ConversionContext context)
+		public CoordinateMapper(App.Metadata.IGraphicsTarget context)
 		{
 			this.context = context;
 		}

@@ -2,7 +2,7 @@ using System;
 using ImageGear.Core;
 using ImageGear.Display;
 using ImageGear.ART;
-using b;
+using App.Metadata;
 
 namespace ArtRendering
 {
@@ -13,7 +13,7 @@ namespace ArtRendering
 		// use only, so not documented. They are used by the
 		// rendering methods for creation of overloaded ImGearARTConversions.
 		//-------------------------------------------------
-		public DeviceCoordinateConverter(IImGearScrollableView pageView, ImGearPageDisplay pageDisplay, ImGearARTPage artPage, ConversionContext context, int offsetLeft, int offsetTop) : base(context) 
+		public DeviceCoordinateConverter(IImGearScrollableView pageView, ImGearPageDisplay pageDisplay, ImGearARTPage artPage, App.Metadata.IGraphicsTarget context, int offsetLeft, int offsetTop) : base(context) 
 		{
 			this.pageView = pageView;
 			this.pageDisplay = pageDisplay;
@@ -36,7 +36,7 @@ namespace ArtRendering
 			coords[1].Y = rect.Bottom;
 
 			RotatePoints(pageDisplay.Page, pageView, ImGearCoordConvModes.IMAGE_TO_DEVICE, coords);
-			pageDisplay.a(pageView, context, ImGearCoordConvModes.IMAGE_TO_DEVICE, coords);
+			pageDisplay.ConvertCoordinates(pageView, ImGearCoordConvModes.IMAGE_TO_DEVICE, coords);
 
 			// Rotation or mirroring can swap the corners, so the rectangle is rebuilt from min and
 			// max. Width and height are inclusive, so corners 10 and 19 give a width of 10.
@@ -77,12 +77,12 @@ namespace ArtRendering
 			// Image-to-device applies the annotation layer's orientation in image space first, and
 			// only then the page display transform.
 			RotatePoints(pageDisplay.Page, pageView, ImGearCoordConvModes.IMAGE_TO_DEVICE, points);
-			pageDisplay.a(pageView, context, ImGearCoordConvModes.IMAGE_TO_DEVICE, points);
+			pageDisplay.ConvertCoordinates(pageView, ImGearCoordConvModes.IMAGE_TO_DEVICE, points);
 		}
 
 		public override void ToImage(Array points)
 		{
-			pageDisplay.a(pageView, context, ImGearCoordConvModes.DEVICE_TO_IMAGE, points);
+			pageDisplay.ConvertCoordinates(pageView, ImGearCoordConvModes.DEVICE_TO_IMAGE, points);
 			// Device-to-image runs in the reverse order of ToDevice: first undo the display
 			// transform, then remove the layer orientation. Swapping the two steps would unrotate
 			// points that are still in view space.
@@ -97,7 +97,7 @@ namespace ArtRendering
 			coords[0].Y = point.Y;
 
 			RotatePoints(pageDisplay.Page, pageView, ImGearCoordConvModes.IMAGE_TO_DEVICE, coords);
-			pageDisplay.a(pageView, context, ImGearCoordConvModes.IMAGE_TO_DEVICE, coords);
+			pageDisplay.ConvertCoordinates(pageView, ImGearCoordConvModes.IMAGE_TO_DEVICE, coords);
 
 			// The names are swapped, but the values are not: the point is still built as (X -
 			// origin.X, Y - origin.Y).
@@ -207,7 +207,7 @@ namespace ArtRendering
 		internal int GetPageResolution()
 		{
 			if (pageDisplay != null && (pageDisplay.Page != null)) {
-				int resolution = pageDisplay.Page.DIB.cs();
+				int resolution = pageDisplay.Page.DIB.GetHorizontalDpi();
 				// A missing page or a resolution of 0 or less falls back to ScreenDpi, so the font
 				// size never scales by zero.
 				if (resolution > 0) return resolution; else return (int)ScreenDpi;
@@ -251,7 +251,7 @@ namespace ArtRendering
 
 			// Flips and rotations are measured against this rectangle's width and height. For
 			// example, TOP_RIGHT maps x = 30 on a 100 wide rectangle to 70.
-			ImGearRectangle oldRect = artPage.a(page, pageView);
+			ImGearRectangle oldRect = artPage.GetPageBounds(page, pageView);
 			int imgWidth = oldRect.Width;
 			int imgHeight = oldRect.Height;
 
@@ -320,7 +320,7 @@ namespace ArtRendering
 		{
 			ImGearOrientationModes artOrientation = this.ArtOrientation;
 
-			ImGearRectangle oldRect = artPage.a(page, pageView);
+			ImGearRectangle oldRect = artPage.GetPageBounds(page, pageView);
 			int imgWidth = oldRect.Width;
 			int imgHeight = oldRect.Height;
 

@@ -128,7 +128,7 @@ namespace ArtRendering {
 			ImageGear.Core.ImGearSize size = new ImageGear.Core.ImGearSize();
 			// Quarter-turn orientations swap the size; for example, 100x40 at such an orientation
 			// gives cX 40 and cY 100.
-			if (ImageGear.Display.ImGearPageDisplay.a(orientation))
+			if (ImageGear.Display.ImGearPageDisplay.IsDrawOrientationVertical(orientation))
 			{
 				size.cX = height;
 				size.cY = width;

@@ -13,7 +13,7 @@ namespace ArtRendering
     /// </summary>
     internal class DrawContext2 : CoordinateMapper
     {
-        public DrawContext2(b.ConversionContext context)
+        public DrawContext2(App.Metadata.IGraphicsTarget context)
             :base(context)
         {
         }

@@ -1,4 +1,4 @@
-using b;
+using App.Metadata;
 using ArtRendering;
 
 namespace ArtRendering
@@ -12,7 +12,7 @@ namespace ArtRendering
 		/// <summary>
 		/// Kept from construction for the mark's lifetime; this class never replaces it.
 		/// </summary>
-		private ConversionContext conversionContext;
+		private App.Metadata.IGraphicsTarget conversionContext;
 
 		public int HandleSize = 4;
 				
@@ -23,7 +23,7 @@ namespace ArtRendering
 		/// Constructor. Initializes all members.
 		/// </summary>
 		/// <param name="context">Context that mark is applied to.</param>
-		public MarkBase(ConversionContext context)
+		public MarkBase(App.Metadata.IGraphicsTarget context)
 		{
 			conversionContext = context;			
 			// A MarkID of -1 means no identifier has been assigned yet.

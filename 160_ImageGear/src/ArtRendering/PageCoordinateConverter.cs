@@ -52,7 +52,7 @@ namespace ArtRendering {
             // Uses the page's own DPI when a page is shown and reports a positive value. Otherwise
             // it falls back to 96.
             if (null != pageDisplay && null != pageDisplay.Page) {
-                int nPageDPI = pageDisplay.Page.DIB.cs();
+                int nPageDPI = pageDisplay.Page.DIB.GetHorizontalDpi();
                 if (0 < nPageDPI) {
                     return nPageDPI;
                 }
@@ -223,7 +223,7 @@ namespace ArtRendering {
         }
 
         public SDrawSize ConvertMarkToDrawableSize(ImgSize size) {
-            return pageDisplay.ScaleValueToDevice(scrollView, graphics, markToDrawableMode, size);
+            return pageDisplay.ConvertCoordinates(scrollView, graphics, markToDrawableMode, size);
         }
 
         public SDrawSize ConvertDrawableToMarkSize(ImgSize size) {
@@ -258,7 +258,7 @@ namespace ArtRendering {
                     // The view starts unrotated and is combined first with the page orientation,
                     // then with the display orientation. Either source may be null and is then
                     // skipped.
-                    viewOrient = ImGearOrientation.a(viewOrient.Value, artPage.Orientation.Value);
+                    viewOrient = ImGearOrientation.CombineModes(viewOrient.Value, artPage.Orientation.Value);
                 }
                 if (null != pageDisplay) {
                     viewOrient = ImGearOrientation.Combine(viewOrient, pageDisplay.Orientation);
@@ -306,7 +306,7 @@ namespace ArtRendering {
             // returned by artPage.a.
             ImGearOrientationModes finalMode = artPage.Orientation.Value;
 
-            ImGearRectangle roiRect = artPage.a(page, frmWnd);
+            ImGearRectangle roiRect = artPage.GetPageBounds(page, frmWnd);
             int width   = roiRect.Width;
             int height  = roiRect.Height;
 
@@ -377,7 +377,7 @@ namespace ArtRendering {
             // region.
             ImGearOrientationModes finalMode = artPage.Orientation.Value;
 
-            ImGearRectangle roiRect = artPage.a(page, frmWnd);
+            ImGearRectangle roiRect = artPage.GetPageBounds(page, frmWnd);
             int width   = roiRect.Width;
             int height  = roiRect.Height;
 
@@ -485,7 +485,7 @@ namespace ArtRendering {
             // and runs after the display transform.
             ImGearOrientationModes finalMode = artPage.Orientation.Value;
 
-            ImGearRectangle roiRect = artPage.a(page, frmWnd);
+            ImGearRectangle roiRect = artPage.GetPageBounds(page, frmWnd);
             int width   = roiRect.Width;
             int height  = roiRect.Height;
 
@@ -551,7 +551,7 @@ namespace ArtRendering {
 
             ImGearOrientationModes finalMode = artPage.Orientation.Value;
 
-            ImGearRectangle roiRect = artPage.a(page, frmWnd);
+            ImGearRectangle roiRect = artPage.GetPageBounds(page, frmWnd);
 
             double angle = 0.0;
             bool   trans = false;

@@ -11,7 +11,7 @@ namespace SharpVectors.Runtime
     /// <summary>
     /// Copying this struct copies only the stream reference, so all copies share one MemoryStream.
     /// </summary>
-    [TypeConverter(typeof(global::A.YED))]
+    [TypeConverter(typeof(global::A.EmbeddedTypeConverter))]
     [Serializable]
     internal struct EmbeddedBitmapData
     {

@@ -640,7 +640,14 @@ namespace ImageGear.Core
         OUTOFMEMORY,
         INDEX_OUT_OF_RANGE,
         // Named by 254 (JPEG 2000): an XMP block that cannot be parsed, raised as a warning.
-        PARSE_XMP_METADATA_CORRUPTED
+        PARSE_XMP_METADATA_CORRUPTED,
+        // Named by the annotation module (160): an ART stream or file whose user data cannot be written or
+        // read, and a mark of an unknown type (raised as warnings).
+        INCOMPATIBLEARTSTREAM,
+        INCOMPATIBLEARTFILE,
+        ARTUnrecognizedMarkType,
+        // Named by the annotation module (266): a secured operation that the access rights do not permit.
+        ERROR_ART_NO_ACCESS
 
     };
 

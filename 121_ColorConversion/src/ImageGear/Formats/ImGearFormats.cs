@@ -57,5 +57,8 @@ namespace ImageGear.Formats
         // Formats of the extra raster codecs (part 023) that the list above does not name; new
         // values, only their uniqueness matters (taken from 2301 up so that other additions do not meet them).
         IRC = 2301,
+        // Named by the annotation module (160): the vector drawing format that its image marks embed; a new
+        // value, only its uniqueness matters.
+        IG_IO_IGA = 46,
     }
 }

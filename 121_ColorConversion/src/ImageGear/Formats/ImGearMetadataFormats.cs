@@ -100,5 +100,7 @@ namespace ImageGear.Formats
         ImGearXWD = (int)ImGearFormats.XWD,
         // Named by the extra raster formats (part 023).
         ImGearSGI = (int)ImGearFormats.SGI,
+        // Named by the annotation module (160): no metadata format yet.
+        UNKNOWN = (int)ImGearFormats.UNKNOWN,
     }
 }

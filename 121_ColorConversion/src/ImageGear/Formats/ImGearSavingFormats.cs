@@ -14,5 +14,9 @@ namespace ImageGear.Formats
         JPG = (int)ImGearFormats.JPG | ((int)ImGearCompressions.JPEG << 16),
         TIF = (int)ImGearFormats.TIF | ((int)ImGearCompressions.AUTO << 16),
         TIF_LZW = (int)ImGearFormats.TIF | ((int)ImGearCompressions.LZW << 16),
+        // Named by the annotation module (160): the image marks save raster pages as PackBits TIFF and vector
+        // pages in the vector drawing format.
+        TIF_PACKBITS = (int)ImGearFormats.TIF | ((int)ImGearCompressions.PACKED_BITS << 16),
+        IG_IO_IGA = (int)ImGearFormats.IG_IO_IGA | ((int)ImGearCompressions.AUTO << 16),
     }
 }

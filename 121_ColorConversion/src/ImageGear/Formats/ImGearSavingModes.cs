@@ -14,5 +14,8 @@ namespace ImageGear.Formats
         // Named by the TWAIN module (189) for saving each acquired page at its page number; a new
         // value, only its uniqueness matters.
         SaveSingleImage,
+        // Named by the annotation module (160) among its page saving modes (replace a page of a stream); a
+        // new value, only its uniqueness matters.
+        REPLACE,
     }
 }

@@ -10,11 +10,9 @@ using ImageGear.Formats;
 using ImageGear.Display;
 using ImageGear.ART;
 using ImageGear.ART.XML;
-using ImageGear.Formats.Vector;
 
 using ArtRendering;
-using b;
-using c;
+using App.Metadata;
 
 namespace ImageGear.ART
 {
@@ -932,19 +930,19 @@ namespace ImageGear.ART
 
             if (page is ImGearRasterPage)
             {
-                BinaryBuffer streamIn = BinaryBuffer.Create();
+                EndianStream streamIn = EndianStream.CreateTempStream();
 
                 ArtPageCodec artSave = new ArtPageCodec();
                 artSave.WriteHeadersAndMarks(artPage, streamIn, null, false);
 
-                streamIn.Seek(0, IGSeekOrigin.End);
+                streamIn.Seek(0, IGSeekOrigin.END);
                 // The buffer is seeked to its end to get its length, and rewound so the whole
                 // buffer can be read back.
                 int streamInLength = (int)(streamIn.Position);
-                streamIn.Seek(0, IGSeekOrigin.Begin);
+                streamIn.Seek(0, IGSeekOrigin.BEGIN);
                 byte[] art30Data = streamIn.ReadBytes(streamInLength);
 
-                distinctID = ImGearMetadataFormats.TIFF;
+                distinctID = ImGearMetadataFormats.TIF;
                 metadataValue = art30Data;
                 metadataKey = 32932;
 
@@ -957,18 +955,18 @@ namespace ImageGear.ART
                     mtree.Children.Remove(32932);
 
                     ImGearMetadataLeaf mleaf = new ImGearMetadataLeaf(distinctID, metadataKey,
-                        metadataValue, ImGearNativeDataTypes.BYTE, false);
+                        metadataValue, ImGearNativeDataTypes.UINT8, false);
                     //adding new leaf
                     mtree.Children.Add(mleaf);
                 }
 
 #pragma warning disable 0618
-                page.World = ArtXmlConverter.PageXmlFromPage(artPage);
+                page.tag = ArtXmlConverter.PageXmlFromPage(artPage);
 #pragma warning restore 0618
             }
             else if (page is ImGearVectorPage)
             {
-                ((ImGearVectorPage)page).SetData(ArtXmlConverter.PageXmlFromPage(artPage), ArtXmlConverter.BuildMarkTable(artPage));
+                ((ImGearVectorPage)page).RestoreState(ArtXmlConverter.PageXmlFromPage(artPage), ArtXmlConverter.BuildMarkTable(artPage));
             }
         }
 
@@ -990,7 +988,7 @@ namespace ImageGear.ART
                 {
                     ImGearMetadataLeaf mleaf = (ImGearMetadataLeaf)node;
                     byte[] artData = (byte[])mleaf.Data;
-                    BinaryBuffer streamOut = BinaryBuffer.Create(artData, 0, artData.Length, IGStreamAccess.GENERIC_READ);
+                    EndianStream streamOut = EndianStream.OpenBuffer(artData, 0, artData.Length, IGStreamAccess.READ);
 
                     ArtPageCodec loader = new ArtPageCodec();
                     artPage = new ImGearARTPage();
@@ -1005,7 +1003,7 @@ namespace ImageGear.ART
                 }
                 else if (page is ImGearVectorPage)
                 {
-                    object data = ((ImGearVectorPage) page).GetData();
+                    object data = ((ImGearVectorPage) page).SaveState();
                     if (data is ImGearARTPageXML)
                     {
                         artPage = ArtXmlConverter.PageFromXml((ImGearARTPageXML) data);
@@ -1050,10 +1048,10 @@ namespace ImageGear.ART
             IGGraphics ig = new IGGraphics(gr, scrollableView);
 
             // Apply annotations to canvas Graphics
-            artPage.OpBurnInToBitmap(page, bmp, scrollableView, pageDisplay, ig, burnOptions, groupIndexes);
+            artPage._byPassRender(page, bmp, scrollableView, pageDisplay, ig, burnOptions, groupIndexes);
 
             // Convert the annotated canvas to ImGearRasterPage
-            ImGearRasterPage img = RasterPageFactory.FromImage(bmp);
+            ImGearRasterPage img = ImGearRasterPage.CreateFromImage(bmp);
             // The new page is given the source resolution so that physical size is kept.
             img.DIB.ImageResolution = page.DIB.ImageResolution;
 
@@ -1074,11 +1072,11 @@ namespace ImageGear.ART
 
         internal static void CheckLicense()
         {
-            ImGearLicense.AddProduct(ImGearLicenseFeature.ART_SUPPORT, 10);
+            ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.ART, 10);
 
-            bool result = ImGearLicense.CheckProduct();
+            bool result = ImGearLicense.IsLicensed();
             if (!result)
-                ImGearException.ThrowError(ImGearErrorCodes.IMG_CODE_LICENSE, "ART is not licensed.");
+                ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, "ART is not licensed.");
         }
         #endregion License
 
@@ -1116,6 +1114,11 @@ namespace ImageGear.ART
 
             public void EnableScrollBar(ImGearScrollBarType sbType, bool bState)
             {
+            }
+
+            public bool IsScrollBarEnabled(ImGearScrollBarType sbType)
+            {
+                return false;
             }
 
             public ImGearSize GetScrollBarDimensions(ImGearScrollBarType sbType)

@@ -1,6 +1,5 @@
 using ImageGear.ART.XML;
 using ImageGear.Core;
-using ImageGear.Formats.Vector;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using ArtRendering;

@@ -16,7 +16,6 @@ namespace ImageGear.ART
     using ImageGear.Core;
     using ImageGear.Display;
     using ImageGear.Formats;
-    using ImageGear.Formats.Vector;
     using ImageGear.ART.XML;
 
     /// <summary>
@@ -515,7 +514,7 @@ namespace ImageGear.ART
                 //
                 // Text must be rotated instead of rotating the whole button
                 //
-                if(ImGearPageDisplay.a(paintInfo.Converter.FinalOrientation))
+                if(ImGearPageDisplay.IsDrawOrientationVertical(paintInfo.Converter.FinalOrientation))
                 {
                     width = rectangle.Height;
                     height = rectangle.Width;
@@ -539,7 +538,7 @@ namespace ImageGear.ART
                     rect = new System.Drawing.RectangleF(0, 0, width, height);
                 bitmapGraphics.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias;
 				bitmapGraphics.DrawString(Text, drawableFont, solid, rect, stringFormat);
-                System.Drawing.RotateFlipType rfType = ImGearPageDisplay.a(paintInfo.Converter.FinalOrientation);
+                System.Drawing.RotateFlipType rfType = ImGearPageDisplay.ConvertOrientationToRotateFlipType(paintInfo.Converter.FinalOrientation);
                 // Only the text bitmap is rotated; the button frame was already drawn in device
                 // coordinates.
                 bitmap.RotateFlip(rfType); 

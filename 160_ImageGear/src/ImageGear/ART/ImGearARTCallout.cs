@@ -2,7 +2,7 @@ using System;
 using System.Windows.Forms;
 using System.Drawing;
 using ArtRendering;
-using b;
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.ART;
 using ImageGear.ART.XML;

@@ -176,7 +176,7 @@ namespace ImageGear.ART
 					((ImGearARTEncryption)markData.mark).Decrypt();
 
 				// remove from page
-				_ParentPage.markIDList.RemoveItem(markData);
+				_ParentPage.m_order.RemoveItem(markData);
 				// mark is unbound
 				markData.mark = null;
 				// remove mark
@@ -266,7 +266,7 @@ namespace ImageGear.ART
 			ArrayList	items = new ArrayList();
 			
 			// Get move item, and remove it
-			foreach(MarkEntry	mark in _ParentPage.markIDList)
+			foreach(MarkEntry	mark in _ParentPage.m_order)
 			{
 				if(ContainsEntry(mark))
 				{
@@ -275,7 +275,7 @@ namespace ImageGear.ART
 			}
 			foreach(MarkEntry   item in items)
 			{
-				_ParentPage.markIDList.RemoveItem(item);
+				_ParentPage.m_order.RemoveItem(item);
 			}
 			
 			// Update the z order by inserting it
@@ -283,7 +283,7 @@ namespace ImageGear.ART
 			{
 				foreach(MarkEntry item in items)
 				{
-					_ParentPage.markIDList.Add(item);
+					_ParentPage.m_order.Add(item);
 				}
 			}
 			else
@@ -291,7 +291,7 @@ namespace ImageGear.ART
 				int i = 0;
 				foreach(MarkEntry item in items)
 				{
-					_ParentPage.markIDList.InsertAt(i++, item);
+					_ParentPage.m_order.InsertAt(i++, item);
 				}
 			}
 		}
@@ -319,8 +319,8 @@ namespace ImageGear.ART
 		public void Copy()
 		{
 			// Create a clipboard version of the Page
-			ImGearARTPage	clipboardPage = ImGearARTPage.CreateClipboardPage(this, false);
-			ImGearARTPage.a(clipboardPage);
+			ImGearARTPage	clipboardPage = ImGearARTPage.CopyGroup(this, false);
+			ImGearARTPage.CopyToClipboard(clipboardPage);
 		}
 
 
@@ -328,8 +328,8 @@ namespace ImageGear.ART
 		public void Cut()
 		{
 			// Create a clipboard version of the Page
-			ImGearARTPage	clipboardPage = ImGearARTPage.CreateClipboardPage(this, true);
-			ImGearARTPage.a(clipboardPage);
+			ImGearARTPage	clipboardPage = ImGearARTPage.CopyGroup(this, true);
+			ImGearARTPage.CopyToClipboard(clipboardPage);
 		}
 
 		

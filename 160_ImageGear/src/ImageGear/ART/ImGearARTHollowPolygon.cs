@@ -1,5 +1,4 @@
 using ImageGear.Core;
-using ImageGear.Formats.Vector;
 using System;
 using System.Drawing;
 using System.Linq;

@@ -137,7 +137,7 @@ namespace ImageGear.ART
 				// layout settings carry over.
 				if (_PgDisplay == null)
 				{
-					_PgDisplay = new ImGearPageDisplay(value, ImGearPageDisplay.GetDefaultDibFilter());
+					_PgDisplay = new ImGearPageDisplay(value);
 				}
 				else
 				{
@@ -440,13 +440,13 @@ namespace ImageGear.ART
 			_Data = data;
 
 			bool success = false;
-			global::b.BinaryBuffer buffer = null;
+			global::App.Metadata.EndianStream buffer = null;
 
             // Embedded picture data takes priority; the file name is only used when there are no
             // bytes.
             if (_Data.Data != null)
             {
-            	buffer = global::b.BinaryBuffer.FromByteInterleavedBuffer(_Data.Data);
+            	buffer = global::App.Metadata.EndianStream.OpenBytes(_Data.Data);
             	if (buffer.Length > 0)
             	{
             		success = true;
@@ -459,19 +459,19 @@ namespace ImageGear.ART
                 // ratio before loading, so the 3D page is loaded with that ratio.
                 if (ImGearFileFormats.Filters.Contains(ImGearFormats.IG_IO_IGA))
                 {
-                    var vectorFilter = (global::c.FormatFilter)ImGearFileFormats.Filters.Get(ImGearFormats.IG_IO_IGA);
+                    var vectorFilter = (global::Codecs.ImageFormatBase)ImGearFileFormats.Filters.Get(ImGearFormats.IG_IO_IGA);
                     ImGearControlParameter aspectRatio = vectorFilter.InternalParameters.GetByName("AspectRatio");
                     float initialRatio = (float)_Data.AspectRatio;
                     aspectRatio.Value = initialRatio;
-                    Page = ImGearFileFormats.LoadPage(buffer, 0);
+                    Page = ImGearFileFormats.LoadPage(buffer.BaseIO, 0);
 
                     if (Page is ImGearVectorPage)
                     {
                         var page = Page as ImGearVectPage;
-                        ImGearVectorData data = page.VectorData;
+                        ImGearVectorData vectorData = page.VectorData;
                         // Loaded vector data is forced to 3D graphics before the views are
                         // rebuilt.
-                        data.GraphicsType = ImGearVectGraphics.IG_VECTGRAPHICS_3D;
+                        vectorData.GraphicsType = ImGearVectGraphics.DIRECT3D;
                         if (_Data.Mark.UserData != null)
                         {
                             // UserData is read here as semicolon-separated view entries, one per
@@ -483,7 +483,7 @@ namespace ImageGear.ART
                                 // Empty entries, such as one after a trailing semicolon, are
                                 // skipped but still use up an index.
                                 if (viewInfo[i] == "") continue;
-                                setViewInfo(data, viewInfo[i], initialRatio, i);
+                                setViewInfo(vectorData, viewInfo[i], initialRatio, i);
                             }
                         }
                         _Data.Mark.UserData = "";
@@ -496,7 +496,7 @@ namespace ImageGear.ART
                 }
                 else
                 {
-                    Page = ImGearFileFormats.LoadPage(buffer, 0);
+                    Page = ImGearFileFormats.LoadPage(buffer.BaseIO, 0);
                 }
 			}
 			else
@@ -598,7 +598,7 @@ namespace ImageGear.ART
 			// Defaults used when the record has no orientation entry.
 			var orient = ImGearOrientationModes.TOP_LEFT;
 			double aspectRatio = 1.0;
-			var fit = ImGearFitModes.DO_NOTHING;
+			var fit = ImGearFitModes.ACTUAL_SIZE;
 			var alignH = ImGearAlignmentHModes.LEFT;
 			var alignV = ImGearAlignmentVModes.TOP;
 
@@ -656,16 +656,16 @@ namespace ImageGear.ART
 				}
 			}
 
-			global::b.BinaryBuffer buffer = null;
+			global::App.Metadata.EndianStream buffer = null;
 
             // Data is never filled by this constructor, so this branch only runs if it was set
             // elsewhere; normally the page comes from the record or from the file name.
             if (_Data.Data != null)
             {
-            	buffer = global::b.BinaryBuffer.FromByteInterleavedBuffer(_Data.Data);
+            	buffer = global::App.Metadata.EndianStream.OpenBytes(_Data.Data);
             	try
 				{
-					Page = ImGearFileFormats.LoadPage(buffer, 0);
+					Page = ImGearFileFormats.LoadPage(buffer.BaseIO, 0);
 				}
 				finally
 				{
@@ -753,7 +753,7 @@ namespace ImageGear.ART
 				return;
 			}
 
-            using (var stream = global::b.BinaryBuffer.Create())
+            using (var stream = global::App.Metadata.EndianStream.CreateTempStream())
             {
                 // Vector pages are saved in the IGA format and raster pages as PackBits TIFF.
                 if (Page is ImGearVectorPage)
@@ -762,12 +762,12 @@ namespace ImageGear.ART
                     // the old data.
                     if (ImGearFileFormats.Filters.Contains(ImGearFormats.IG_IO_IGA))
                     {
-                        ImGearFileFormats.SavePage(Page, stream, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.IG_IO_IGA);
+                        ImGearFileFormats.SavePage(Page, stream.BaseIO, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.IG_IO_IGA);
                     }
                 }
                 else
                 {
-                    ImGearFileFormats.SavePage(Page, stream, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.TIF_PACKBITS);
+                    ImGearFileFormats.SavePage(Page, stream.BaseIO, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.TIF_PACKBITS);
                 }
                 _Data.Data = new byte[stream.Length];
                 // Rewinds to the start, because saving leaves the position at the end.
@@ -803,14 +803,14 @@ namespace ImageGear.ART
 				_PgDisplay.Layout.ClipRect.Right = deviceRect.Right;
 				_PgDisplay.Layout.ClipRect.Bottom = deviceRect.Bottom;
 
-				_PgDisplay.Background.Mode = ImGearBackgroundModes.COLOR;
+				_PgDisplay.Background.Mode = ImGearBackgroundModes.PATTERN;
 
 				var oldOrient = _PgDisplay.Orientation.Value;
 
 				// The view's orientation is combined with the mark's for this draw only and
 				// restored afterwards, so the stored orientation is unchanged.
 				_PgDisplay.Orientation.Value = ImGearOrientation.Combine(new ImGearOrientation(oldOrient), new ImGearOrientation(view.Converter.FinalOrientation)).Value;
-				_PgDisplay.Draw(view.View, g, view.IsActive, false, view.BandSize);
+				_PgDisplay.Draw(view.View, g);
 
 				_PgDisplay.Orientation.Value = oldOrient;
 			}
@@ -819,14 +819,14 @@ namespace ImageGear.ART
 				var selFill = new HatchBrush(HatchStyle.DiagonalCross, Color.Red, Color.Transparent);
 				g.FillRectangle(selFill, deviceRect);
 
-				var orientation = ImGearOrientation.Concat(view.Converter.FinalOrientation, this.Orientation);
+				var orientation = ImGearOrientation.CombineModes(view.Converter.FinalOrientation, this.Orientation);
 				var format = new StringFormat();
 				format.Alignment = StringAlignment.Center;
 				format.LineAlignment = StringAlignment.Center;
 				float w, h;
 				// For 90-degree orientations the placeholder is drawn unrotated with swapped
 				// sides, then rotated into place.
-				if(ImGearPageDisplay.IsWidthHeightExchanged(orientation.Value))
+				if(ImGearPageDisplay.IsDrawOrientationVertical(orientation.Value))
 				{
 					w = deviceRect.Height;
 					h = deviceRect.Width;
@@ -853,7 +853,7 @@ namespace ImageGear.ART
 				gr.DrawString("No Image", new Font("Arial", 16), 
 					new SolidBrush(Color.White), rect, format);
 				
-				var rotFlip = ImGearPageDisplay.RotateFlipTypeFromOrientation(orientation.Value);
+				var rotFlip = ImGearPageDisplay.ConvertOrientationToRotateFlipType(orientation.Value);
 
 				image.RotateFlip(rotFlip);
 				

@@ -593,9 +593,9 @@ namespace ImageGear.ART
 
 		internal override ImGearARTMarkHitTest HitTestDevicePoint(ImGearDoublePoint hitPoint, MarkBase viewportData, CoordinateMapper filter)
 		{
-			if(ImGearARTPage.m_pARTHitTester != null)
+			if(ImGearARTPage.m_markRenderer != null)
 			{
-				return ImGearARTPage.m_pARTHitTester.HitTest(this,hitPoint,viewportData,filter);
+				return ImGearARTPage.m_markRenderer.HitTest(this,hitPoint,viewportData,filter);
 			}
 			else
 			{

@@ -411,7 +411,7 @@ namespace ImageGear.ART
 					}
 					catch (System.Runtime.Serialization.SerializationException)
 					{
-						ImGearWarning.SetLastWarning(ImGearErrorCodes.INCOMPATIBLEARTSTREAM, "Can't serialize user data.");
+						ImGearWarning.Warning(ImGearErrorCodes.INCOMPATIBLEARTSTREAM, "Can't serialize user data.");
 					}
 				}
 				finally
@@ -448,7 +448,7 @@ namespace ImageGear.ART
 						}
 						catch (System.Runtime.Serialization.SerializationException)
 						{
-							ImGearWarning.SetLastWarning(ImGearErrorCodes.INCOMPATIBLEARTFILE, "Can't read user data.");
+							ImGearWarning.Warning(ImGearErrorCodes.INCOMPATIBLEARTFILE, "Can't read user data.");
 						}
 					}
 					finally
@@ -508,12 +508,12 @@ namespace ImageGear.ART
 
 		internal virtual void PaintOverlay(MarkBase markBase, CoordinateMapper mapper)
 		{
-			PaintSelectionLayer(ImGearARTPage.cb, markBase, mapper);
+			PaintSelectionLayer(ImGearARTPage.m_markRenderer, markBase, mapper);
 		}
 
 		internal virtual void PaintSelection(MarkBase markBase, CoordinateMapper mapper)
 		{
-			IMarkRenderer renderer = ImGearARTPage.cb;
+			IMarkRenderer renderer = ImGearARTPage.m_markRenderer;
 			if (renderer != null)
 			{
 				renderer.DrawSelection(this, markBase, mapper);

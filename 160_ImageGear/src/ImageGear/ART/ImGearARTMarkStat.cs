@@ -114,7 +114,7 @@ namespace ImageGear.ART {
                 // An unknown type raises a warning and returns null, so callers must check for
                 // null here as well.
                 default:
-                    ImGearWarning.UnconditionalWarning(ImGearErrorCodes.ARTUnrecognizedMarkType, "Unrecognized Mark Type: " + mark.Type);
+                    ImGearWarning.Warning(ImGearErrorCodes.ARTUnrecognizedMarkType, "Unrecognized Mark Type: " + mark.Type);
                     return null;
             }
         }

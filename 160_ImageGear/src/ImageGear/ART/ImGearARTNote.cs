@@ -11,7 +11,6 @@ using ArtRendering;
 using ImageGear.Core;
 using ImageGear.Display;
 using ImageGear.Formats;
-using ImageGear.Formats.Vector;
 using ImageGear.ART.XML;
 
 namespace ImageGear.ART

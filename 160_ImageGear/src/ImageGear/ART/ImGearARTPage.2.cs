@@ -523,13 +523,13 @@ namespace ImageGear.ART {
 			// that format keeps.
 			ImGearART.SavePageXml(marks, ms);
 			// Copy to memory buffer
-			b.BinaryBuffer buffer = b.BinaryBuffer.b(ms);
+			App.Metadata.EndianStream buffer = App.Metadata.EndianStream.WrapStream(ms);
 			// The buffer is sized by seeking to the end and reading the position, then rewound
 			// before the bytes are read.
 			buffer.Seek(0, IGSeekOrigin.END);
 			int size = (int)buffer.Position;
-			buffer.Seek(0, IGSeekOrigin.START);
-			byte[] bytes = buffer.c(size);
+			buffer.Seek(0, IGSeekOrigin.BEGIN);
+			byte[] bytes = buffer.ReadBytes(size);
 			// Put in clipboard
 			DataFormats.Format formatData = DataFormats.GetFormat("ART30Data");
 			DataFormats.Format formatCount = DataFormats.GetFormat("ART30Count");
@@ -876,7 +876,7 @@ namespace ImageGear.ART {
 		}
 		#endregion Internal helper functions
 
-		internal override void PageDraw(IImGearScrollableView pageView, ImGearPageDisplay pageDisplay, b.ConversionContext gr, int offsetLeft, int offsetTop, bool view, object blend_mode, int blend_intensity) {
+		internal override void RenderAnnotation(IImGearScrollableView pageView, ImGearPageDisplay pageDisplay, App.Metadata.IGraphicsTarget gr, int offsetLeft, int offsetTop, bool view, object blend_mode, int blend_intensity) {
 			// Rendering
 			if (gr is IGGraphics) {
 				IGGraphics iggr = gr as IGGraphics;

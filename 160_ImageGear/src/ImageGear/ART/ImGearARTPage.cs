@@ -3,11 +3,8 @@ namespace ImageGear.ART
 	using ImageGear.Core;
 	using ImageGear.Formats;
 	using ImageGear.ART.XML;
-	using ImageGear.OCR;
 	using System;
 	using System.Collections;
-	using ImageGear.Formats.Xml;
-	using ImageGear.Formats.Vector;
 	using System.Collections.Generic;
 	using System.Drawing.Drawing2D;
 	using System.Drawing.Imaging;
@@ -64,10 +61,8 @@ namespace ArtRendering
 	using ImageGear.Core;
 	using ImageGear.Formats;
 	using ImageGear.ART.XML;
-	using ImageGear.OCR;
 	using System;
 	using System.Collections;
-	using ImageGear.Formats.Xml;
 	using ImageGear.ART;
 	using System.Collections.Generic;
 

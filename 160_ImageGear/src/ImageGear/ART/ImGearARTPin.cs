@@ -1,6 +1,6 @@
 using System.Windows.Forms;
 using ArtRendering;
-using b;
+using App.Metadata;
 using ImageGear.Core;
 using ImageGear.ART;
 using ImageGear.ART.XML;

@@ -16,7 +16,6 @@ namespace ImageGear.ART
     using ImageGear.Core;
     using ImageGear.Display;
     using ImageGear.Formats;
-    using ImageGear.Formats.Vector;
     using ImageGear.ART.XML;
 
     /// <summary>

@@ -464,8 +464,8 @@ namespace ImageGear.ART
         {
             // Without the dialog service the polygon can never be hit, and the test always reports
             // OUTSIDE.
-            if (ImGearARTPage.m_svcARTDialogs != null)
-                return ImGearARTPage.m_svcARTDialogs.HitTest(this, pt, markBase, mapper);
+            if (ImGearARTPage.m_markRenderer != null)
+                return ImGearARTPage.m_markRenderer.HitTest(this, pt, markBase, mapper);
             else
                 return ImGearARTMarkHitTest.OUTSIDE;
         }

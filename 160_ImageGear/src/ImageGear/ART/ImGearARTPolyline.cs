@@ -541,8 +541,8 @@ namespace ImageGear.ART
  ImGearARTMarkHitTest HitTestDevicePoint(ImageGear.Core.ImGearDoublePoint dPoint, MarkBase prms, CoordinateMapper converter)
 		{
 			ImGearARTMarkHitTest hittest = ImGearARTMarkHitTest.OUTSIDE;
-			if (ImGearARTPage.MarkRenderer != null)
-				hittest = ImGearARTPage.MarkRenderer.HitTest(this, dPoint, prms, converter);
+			if (ImGearARTPage.m_markRenderer != null)
+				hittest = ImGearARTPage.m_markRenderer.HitTest(this, dPoint, prms, converter);
 			return hittest;
 		}
 		internal

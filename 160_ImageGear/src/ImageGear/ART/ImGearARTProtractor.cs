@@ -3,7 +3,6 @@ using System.Drawing;
 using System.Collections.Generic;
 using ImageGear.Core;
 using ImageGear.Formats;
-using ImageGear.Formats.Vector;
 using ArtRendering;
 
 namespace ImageGear.ART
@@ -327,7 +326,7 @@ namespace ImageGear.ART
             float bitmapHeight;
             // Orientations that use a vertical flip also swap the axes, so the target rectangle
             // swaps width and height to match the bitmap after RotateFlip.
-            if (ImageGear.Display.ImGearPageDisplay.IsVFlipUsedToOriantate(
+            if (ImageGear.Display.ImGearPageDisplay.IsDrawOrientationVertical(
                 info.Converter.FinalOrientation))
             {
                 bitmapWidth = textRectangleF.Height;
@@ -344,7 +343,7 @@ namespace ImageGear.ART
             // The label is drawn upright into the bitmap, then rotated or flipped to the display
             // orientation, so the text follows the page and not the screen axes.
             RotateFlipType rotateFlip = ImageGear.Display.ImGearPageDisplay.
-                adaptOrientationToRotateFlipType(info.Converter.
+                ConvertOrientationToRotateFlipType(info.Converter.
                 FinalOrientation);
             bitmap.RotateFlip(rotateFlip);
             System.Drawing.Imaging.ImageAttributes imageAttr = 
@@ -628,8 +627,8 @@ namespace ImageGear.ART
 		internal override ImGearARTMarkHitTest HitTestDevicePoint(ImGearDoublePoint normalizedPoint,  
 			MarkBase markBase, CoordinateMapper mapper)
 		{
-			if (null != ImGearARTPage.HitTester)
-				return ImGearARTPage.HitTester.HitTest(this, normalizedPoint, 
+			if (null != ImGearARTPage.m_markRenderer)
+				return ImGearARTPage.m_markRenderer.HitTest(this, normalizedPoint, 
 					markBase, mapper);
 			return ImGearARTMarkHitTest.OUTSIDE;
 		}

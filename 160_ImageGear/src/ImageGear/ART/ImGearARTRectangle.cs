@@ -1,7 +1,6 @@
 using ImageGear.ART.XML;
 using ImageGear.Core;
 using ImageGear.Display;
-using ImageGear.Formats.Vector;
 using System;
 using System.Drawing;
 using ArtRendering;

@@ -4,7 +4,6 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.Windows.Forms;
 using ImageGear.Core;
-using ImageGear.Formats.Vector;
 
 using ImageGear.Display;
 using ImageGear.ART.XML;
@@ -150,11 +149,11 @@ namespace ImageGear.ART
             ImGearRectangle markRect = new ImGearRectangle(Bounds);
 
             rect = context.Converter.ConvertMarkToDrawableRect(markRect);
-            ImGearOrientation orientation = ImGearOrientation.Combine(context.Converter.FinalOrientation, this.Orientation);
+            ImGearOrientation orientation = ImGearOrientation.CombineModes(context.Converter.FinalOrientation, this.Orientation);
             uint width, height;
             // For 90 or 270 degree orientations the bitmap is laid out with width and height
             // swapped so that, after RotateFlip, it matches the on-screen rectangle.
-            if (ImGearPageDisplay.DoInverse(orientation.Value))
+            if (ImGearPageDisplay.IsDrawOrientationVertical(orientation.Value))
             {
                 width = (uint)markRect.Height;
                 height = (uint)markRect.Width;
@@ -192,7 +191,7 @@ namespace ImageGear.ART
             Graphics g = Graphics.FromImage(bitmap);
             rtfControl.Format(g, r);
 
-            RotateFlipType rotateFlipType = ImGearPageDisplay.ImGearOrientation2GdiRotateFlipType(orientation.Value);
+            RotateFlipType rotateFlipType = ImGearPageDisplay.ConvertOrientationToRotateFlipType(orientation.Value);
             // Must happen after Format, which draws upright; rotating first would put the text in
             // the wrong orientation.
             bitmap.RotateFlip(rotateFlipType);

@@ -475,7 +475,7 @@ namespace ImageGear.ART
 
 			// For orientations that swap axes, the rotated bitmap has width and height exchanged,
 			// so the destination size must be exchanged too.
-			if (ImGearPageDisplay.NeedSwapOrientation(e.Converter.FinalOrientation))
+			if (ImGearPageDisplay.IsDrawOrientationVertical(e.Converter.FinalOrientation))
 			{
 				xPagBitSize = messageRect.Height;
 				yPagBitSize = messageRect.Width;
@@ -489,7 +489,7 @@ namespace ImageGear.ART
 			messageGraphics.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias;
 			messageGraphics.DrawString(message, tempFont, tempBrush, 0, 0, drawFormat);
 								 
-			RotateFlipType rotateType = ImGearPageDisplay.GetRotateFlipTypes(e.Converter.FinalOrientation);
+			RotateFlipType rotateType = ImGearPageDisplay.ConvertOrientationToRotateFlipType(e.Converter.FinalOrientation);
 			
 			tempMessageMarkBitmap.RotateFlip(rotateType);
 
@@ -515,19 +515,19 @@ namespace ImageGear.ART
             // Note that the order of cases does not match that in constants!
 			switch (orient)
 			{
-				case ImGearOrientationModes.BOTTOMLEFT:
+				case ImGearOrientationModes.BOTTOM_LEFT:
 					return new SizeF(0, -size.Height);
-				case ImGearOrientationModes.BOTTOMRIGHT:
+				case ImGearOrientationModes.BOTTOM_RIGHT:
 					return new SizeF(-size.Width, -size.Height);
-				case ImGearOrientationModes.LEFTBOTTOM:
+				case ImGearOrientationModes.LEFT_BOTTOM:
 					return new SizeF(0, -size.Width);
-				case ImGearOrientationModes.RIGHTBOTTOM:
+				case ImGearOrientationModes.RIGHT_BOTTOM:
 					return new SizeF(-size.Height, -size.Width);
-				case ImGearOrientationModes.RIGHTTOP:
+				case ImGearOrientationModes.RIGHT_TOP:
 					return new SizeF(-size.Height, 0);
-				case ImGearOrientationModes.TOPRIGHT :
+				case ImGearOrientationModes.TOP_RIGHT :
 					return new SizeF(-size.Width, 0);
-				case ImGearOrientationModes.TOPLEFT :
+				case ImGearOrientationModes.TOP_LEFT :
 				// TOPLEFT and any unlisted mode need no offset.
 				default:
 					return new SizeF(0, 0);
@@ -551,8 +551,8 @@ namespace ImageGear.ART
 		/// </summary>
 		internal override ImGearARTMarkHitTest HitTestDevicePoint(ImGearDoublePoint p, MarkBase markBase, CoordinateMapper mapper)
 		{
-			if (ImGearARTPage.userHitTest != null)
-				return ImGearARTPage.userHitTest.HitTest(this, p, markBase, mapper);
+			if (ImGearARTPage.m_markRenderer != null)
+				return ImGearARTPage.m_markRenderer.HitTest(this, p, markBase, mapper);
 			else
 				return ImGearARTMarkHitTest.OUTSIDE;
 		}

@@ -279,7 +279,7 @@ namespace ImageGear.ART
 			format.LineAlignment = yAlignment;
 
 			// final orientation
-            ImGearOrientation orientationFinal = ImGearOrientation.MakeFinal(drawing.Converter.FinalOrientation, 
+            ImGearOrientation orientationFinal = ImGearOrientation.CombineModes(drawing.Converter.FinalOrientation, 
                 this.Orientation);
 
 			// area of the text
@@ -323,7 +323,7 @@ namespace ImageGear.ART
 					// its width and height depend on the final orientation
 					float fbitmapHeight;
 					float fbitmapWidth;
-					if (ImGearPageDisplay.FinalOrietationIsRotated(orientationFinal.Value))
+					if (ImGearPageDisplay.IsDrawOrientationVertical(orientationFinal.Value))
 					{
 						fbitmapHeight = roundRect.Height;
 						fbitmapWidth = roundRect.Width;
@@ -368,7 +368,7 @@ namespace ImageGear.ART
 						);
 
 					// rotate it to the required orientation
-                    RotateFlipType type = ImGearPageDisplay.FinalOrietationToRotateFlipType(orientationFinal.Value);
+                    RotateFlipType type = ImGearPageDisplay.ConvertOrientationToRotateFlipType(orientationFinal.Value);
 					bitmapString.RotateFlip(type);
 
 					// trasparency
@@ -654,7 +654,7 @@ namespace ImageGear.ART
 			CoordinateMapper renderContext)
 		{
 			// let the drawer do the hit test
-			IMarkRenderer drawer = ImGearARTPage.DebugDrawer;
+			IMarkRenderer drawer = ImGearARTPage.m_markRenderer;
 			if (drawer != null)
 			{
 				return drawer.HitTest(

@@ -744,6 +744,9 @@ namespace ImageGear.ART
 	{
 		IMAGE_COORD = 1,
 		DEVICE_COORD = 2,
+		// The coordinates of a mark saved without a page entry (ArtXmlConverter); a new value, only its
+		// uniqueness matters.
+		DELTA = 3,
 	}
 
 	/// <summary>

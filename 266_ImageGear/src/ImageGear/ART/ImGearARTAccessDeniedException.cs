@@ -18,7 +18,7 @@ namespace ImageGear.ART
 			ImGearARTAccessRights   requiredAccessRights,
 			ImGearARTPage			artPage,
 			Object					secureObject)
-			: base(ImGearErrorCodes.ERROR_ART_NO_ACCESS)
+			: base(ImGearErrorCodes.ERROR_ART_NO_ACCESS, string.Empty, 0, 0)
 		{
 			// Assignment goes through private setters, so the values are fixed once the exception
 			// is built.
