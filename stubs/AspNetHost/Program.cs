@@ -69,7 +69,7 @@ namespace AspNetHost
                 string path = req.Url.AbsolutePath;
                 string query = req.Url.Query.TrimStart('?');
                 Response res = host.Process(req.HttpMethod, path, query, req.ProtocolVersion.ToString(), headers.ToArray(), body,
-                    req.RemoteEndPoint.Address.ToString(), req.RemoteEndPoint.Port, req.LocalEndPoint.Port);
+                    req.RemoteEndPoint.Address.ToString(), req.RemoteEndPoint.Port, req.LocalEndPoint.Address.ToString(), req.LocalEndPoint.Port);
 
                 ctx.Response.StatusCode = res.Status;
                 ctx.Response.StatusDescription = res.StatusDescription ?? string.Empty;
@@ -119,9 +119,9 @@ namespace AspNetHost
         }
 
         public Response Process(string verb, string path, string query, string protocol, string[] headers, byte[] body,
-            string remoteAddress, int remotePort, int localPort)
+            string remoteAddress, int remotePort, string localAddress, int localPort)
         {
-            WorkerRequest wr = new WorkerRequest(verb, path, query, protocol, headers, body, remoteAddress, remotePort, localPort);
+            WorkerRequest wr = new WorkerRequest(verb, path, query, protocol, headers, body, remoteAddress, remotePort, localAddress, localPort);
             System.Web.HttpRuntime.ProcessRequest(wr);
             wr.Done.WaitOne();
             return wr.Result();
@@ -130,7 +130,7 @@ namespace AspNetHost
 
     internal class WorkerRequest : SimpleWorkerRequest
     {
-        private readonly string m_Verb, m_Path, m_Query, m_Protocol, m_RemoteAddress;
+        private readonly string m_Verb, m_Path, m_Query, m_Protocol, m_RemoteAddress, m_LocalAddress;
         private readonly string[] m_Headers;
         private readonly byte[] m_Body;
         private readonly int m_RemotePort, m_LocalPort;
@@ -141,7 +141,7 @@ namespace AspNetHost
         internal readonly ManualResetEvent Done = new ManualResetEvent(false);
 
         internal WorkerRequest(string verb, string path, string query, string protocol, string[] headers, byte[] body,
-            string remoteAddress, int remotePort, int localPort)
+            string remoteAddress, int remotePort, string localAddress, int localPort)
             : base(path.TrimStart('/'), query, TextWriter.Null)
         {
             m_Verb = verb;
@@ -152,6 +152,7 @@ namespace AspNetHost
             m_Body = body;
             m_RemoteAddress = remoteAddress;
             m_RemotePort = remotePort;
+            m_LocalAddress = localAddress;
             m_LocalPort = localPort;
         }
 
@@ -173,9 +174,9 @@ namespace AspNetHost
         public override string GetQueryString() { return m_Query; }
         public override string GetRemoteAddress() { return m_RemoteAddress; }
         public override int GetRemotePort() { return m_RemotePort; }
-        public override string GetLocalAddress() { return "127.0.0.1"; }
+        public override string GetLocalAddress() { return m_LocalAddress; }
         public override int GetLocalPort() { return m_LocalPort; }
-        public override string GetServerName() { return "127.0.0.1"; }
+        public override string GetServerName() { return m_LocalAddress; }
 
         public override string GetKnownRequestHeader(int index)
         {

@@ -5,9 +5,7 @@ namespace ESig
     public enum PadType
     {
         Sigma = 1,
-        Sigma_USB = 2,
         Omega = 11,
-        Omega_USB = 12,
         Alpha = 21,
         Alpha_USB = 22,
         DTU1031 = 31,
@@ -24,7 +22,6 @@ namespace ESig
     public enum FileFormat
     {
         FILEFORMAT_TIF = 0,
-        FILEFORMAT_PNG = 1,
         FILEFORMAT_BMP = 2,
         FILEFORMAT_JPG = 3,
         FILEFORMAT_GIF = 4
@@ -44,8 +41,7 @@ namespace ESig
 
     public enum FontWeight
     {
-        FW_NORMAL = 400,
-        FW_BOLD = 700
+        FW_NORMAL = 400
     }
 
     public enum ScrollOption
@@ -58,7 +54,6 @@ namespace ESig
     {
         STPDERR_NO_DEVICE = -3,
         STPDERR_OPEN_DEVICE_FAILED = -5,
-        STPDERR_NOT_OPEN = -6,
         STPDERR_OUT_OF_SEQUENCE = -12
     }
 }

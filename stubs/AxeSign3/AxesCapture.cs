@@ -1,7 +1,7 @@
 // Stand-in for the ePad eSign3 ActiveX capture control (AxeSign3.AxesCapture) and the interop types it uses
-// (eSign3.FILETYPE, eSign3.ERROR_TYPE): no ActiveX or pad hardware here. A simulated pad is plugged in with
-// AxesCapture.Plug and hands over the strokes given to it when a signature is taken. Only the members that
-// the callers use.
+// (eSign3.FILETYPE, eSign3.ERROR_TYPE): no ActiveX or pad hardware here, so no pad is connected and no
+// signature can be taken; a signature saved earlier (GetSignData's text) opens, verifies and draws. Only the
+// members that the callers use.
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -22,23 +22,8 @@ namespace AxeSign3
 {
     public class AxesCapture : Control, ISupportInitialize
     {
-        private static string s_Device;
-        private static Point[][] s_Strokes = new Point[0][];
-
         private Point[][] m_Strokes;
         private string m_SignedHash;
-
-        /// <summary>Plugs in a pad of that name (null: none).</summary>
-        public static void Plug(string device)
-        {
-            s_Device = device;
-        }
-
-        /// <summary>The strokes the signer writes on the pad when asked to sign (pad points, 0..1000 each way).</summary>
-        public static void Sign(params Point[][] strokes)
-        {
-            s_Strokes = strokes ?? new Point[0][];
-        }
 
         public AxHost.State OcxState { get; set; }
 
@@ -47,10 +32,10 @@ namespace AxeSign3
         /// <summary>The hash of the content being signed; a signature records the hash it was taken over.</summary>
         public string HashData { get; set; }
 
-        /// <summary>The name of the pad connected, null when none.</summary>
+        /// <summary>The name of the pad connected: none here.</summary>
         public object ConnectedDevice
         {
-            get { return s_Device; }
+            get { return null; }
         }
 
         /// <summary>1 while a signature is held, else 0.</summary>
@@ -67,17 +52,10 @@ namespace AxeSign3
         {
         }
 
-        /// <summary>
-        /// Takes a signature on the pad (the capture dialog under the caption set): 1 (OK) once the signer has
-        /// written, 2 (Cancel) when no pad is connected or nothing was written.
-        /// </summary>
+        /// <summary>Takes a signature on the pad: 2 (Cancel), as no pad is connected.</summary>
         public int StartSign(int showDialog, int options)
         {
-            if (s_Device == null || s_Strokes.Length == 0)
-                return 2;
-            m_Strokes = s_Strokes;
-            m_SignedHash = HashData;
-            return 1;
+            return 2;
         }
 
         public void SetSignAppearanceOptionsEx(int a, int b, int c, int d, int e, int f)

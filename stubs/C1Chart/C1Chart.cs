@@ -12,12 +12,12 @@ using System.Windows.Forms;
 namespace C1.Win.C1Chart
 {
     public enum BorderStyleEnum { None, Solid, Dashed, Dotted, Opaque, Raised, Inset, Double, PlainRaised, Schematic, SingleRaisedInner, ThinLine }
-    public enum SymbolShapeEnum { None, Dot, Box, Triangle, Diamond, Star, VerticalLine, HorizontalLine, Cross, Circle, Square, InvertedTriangle, DiagonalCross, OpenTriangle, OpenDiamond, Pentagon, Sphere }
+    public enum SymbolShapeEnum { None, Dot, Box, Triangle, Diamond, Star, Cross, Circle, Square, DiagonalCross, Pentagon, Sphere }
     public enum AlignHorzEnum { General, Near, Center, Far }
     public enum AlignVertEnum { Near, Center, Far }
     public enum LabelCompassEnum { North, South, East, West, NorthEast, NorthWest, SouthEast, SouthWest, Center, Auto, TopLeft, TopRight, BottomLeft, BottomRight }
-    public enum AttachMethodEnum { Coordinate, DataCoordinate, DataIndex }
-    public enum LinePatternEnum { Solid, Dash, Dot, DashDot, DashDotDot, LongDash, MediumDot, None }
+    public enum AttachMethodEnum { Coordinate, DataIndex }
+    public enum LinePatternEnum { Solid, Dash, Dot, DashDot, DashDotDot, MediumDot, None }
     public enum CoordinateFocusEnum { XCoord, YCoord, XandYCoord }
     public enum ChartRegionEnum { Outside, ChartArea, PlotArea, Header, Footer, Legend }
 
@@ -284,7 +284,6 @@ namespace C1.Win.C1Chart
         internal ChartGroupsCollection(C1Chart chart) { m_Groups = new[] { new ChartGroup(chart, 0), new ChartGroup(chart, 1) }; }
         public ChartGroup this[int index] { get { return m_Groups[index]; } }
         public ChartGroup Group0 { get { return m_Groups[0]; } }
-        public ChartGroup Group1 { get { return m_Groups[1]; } }
     }
 
     public class AttachMethodData

@@ -1,5 +1,5 @@
 // Stand-in for the ECG workstation's application type library (CCMDW): the running workstation with its
-// tests and events, and the test class it records.
+// tests and events.
 using System;
 using System.Collections.Generic;
 using CcBase;
@@ -12,36 +12,6 @@ namespace CCMDW
     public delegate void _ApplicationEvents_OnSelectTestEventHandler(ITest Test);
     public delegate void _ApplicationEvents_OnSelectPatientEventHandler(IPatient Patient);
     public delegate void _ApplicationEvents_OnQuitEventHandler();
-
-    public class TestClass : ITest, IPersistent2
-    {
-        private readonly string id;
-        private readonly Interpretations interpretations = new Interpretations();
-
-        public TestClass(string Id, IPatient Patient, TestType TestType, DateTime DateTime)
-        {
-            id = Id;
-            this.Patient = Patient;
-            this.TestType = TestType;
-            this.DateTime = DateTime;
-        }
-
-        public IPatient Patient { get; private set; }
-        public TestType TestType { get; private set; }
-        public DateTime DateTime { get; private set; }
-        public Interpretations Interpretations { get { return interpretations; } }
-        public bool IsConfirmed { get; set; }
-
-        public bool Confirmed()
-        {
-            return IsConfirmed;
-        }
-
-        public string GetIdAsString()
-        {
-            return id;
-        }
-    }
 
     /// <summary>The running workstation: the tests it holds, the one shown, the signed-in user.</summary>
     public class MDWClass
@@ -61,14 +31,6 @@ namespace CCMDW
         public ITest CurrentTest()
         {
             return current;
-        }
-
-        /// <summary>A test recorded on the workstation becomes the one shown.</summary>
-        public void RecordTest(ITest Test)
-        {
-            tests.Add(Test);
-            current = Test;
-            if (OnNewTest != null) OnNewTest(Test);
         }
 
         public bool TestExists(string Test)

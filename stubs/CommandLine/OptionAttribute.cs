@@ -3,7 +3,7 @@ using System;
 
 namespace CommandLine
 {
-    /// <summary>Marks a property as a switch: --LongName=value, --LongName value or -c value.</summary>
+    /// <summary>Marks a property as a switch: --LongName=value or --LongName value.</summary>
     [AttributeUsage(AttributeTargets.Property, AllowMultiple = false, Inherited = true)]
     public sealed class OptionAttribute : Attribute
     {
@@ -12,21 +12,10 @@ namespace CommandLine
             LongName = longName;
         }
 
-        public OptionAttribute(char shortName, string longName)
-            : this(longName)
-        {
-            ShortName = shortName;
-        }
-
         public string LongName { get; private set; }
-
-        public char? ShortName { get; private set; }
 
         /// <summary>Parsing fails when a required switch is missing.</summary>
         public bool Required { get; set; }
-
-        /// <summary>Value given to the property before the arguments are read.</summary>
-        public object DefaultValue { get; set; }
 
         public string HelpText { get; set; }
     }

@@ -12,28 +12,17 @@ namespace CommandLine
 {
     public class Parser
     {
-        public Parser()
-            : this(new ParserSettings())
-        {
-        }
-
         public Parser(Action<ParserSettings> configuration)
-            : this(new ParserSettings())
         {
             if (configuration == null) throw new ArgumentNullException("configuration");
+            Settings = new ParserSettings();
             configuration(Settings);
-        }
-
-        public Parser(ParserSettings settings)
-        {
-            if (settings == null) throw new ArgumentNullException("settings");
-            Settings = settings;
         }
 
         public ParserSettings Settings { get; private set; }
 
         /// <summary>
-        /// Sets the options' defaults, then the value of each switch given. False (with the usage
+        /// Sets the value of each switch given. False (with the usage
         /// written to HelpWriter) on an unknown switch (unless ignored), a value that does not
         /// convert, a switch without its value, or a required switch left out.
         /// </summary>
@@ -43,10 +32,6 @@ namespace CommandLine
             if (options == null) throw new ArgumentNullException("options");
 
             var specs = GetOptions(options.GetType());
-            foreach (var spec in specs.Where(s => s.Attribute.DefaultValue != null))
-            {
-                SetValue(spec, options, Convert.ToString(spec.Attribute.DefaultValue, CultureInfo.InvariantCulture));
-            }
 
             var errors = new List<string>();
             var given = new HashSet<OptionSpec>();
@@ -65,17 +50,13 @@ namespace CommandLine
                         name = name.Substring(0, equals);
                     }
                 }
-                else if (arg.StartsWith("-", StringComparison.Ordinal) && arg.Length == 2)
-                {
-                    name = arg.Substring(1);
-                }
                 else
                 {
                     if (!Settings.IgnoreUnknownArguments) errors.Add("Unknown argument: " + arg);
                     continue;
                 }
 
-                OptionSpec spec = specs.FirstOrDefault(s => s.Matches(name, Settings.CaseSensitive));
+                OptionSpec spec = specs.FirstOrDefault(s => s.Matches(name));
                 if (spec == null)
                 {
                     if (!Settings.IgnoreUnknownArguments) errors.Add("Unknown option: " + arg);
@@ -132,7 +113,7 @@ namespace CommandLine
         {
             Type target = Nullable.GetUnderlyingType(type) ?? type;
             if (target == typeof(string)) return value;
-            if (target.IsEnum) return Enum.Parse(target, value, !Settings.CaseSensitive);
+            if (target.IsEnum) return Enum.Parse(target, value);
 
             TypeConverter converter = TypeDescriptor.GetConverter(target);
             if (converter != null && converter.CanConvertFrom(typeof(string)))
@@ -154,7 +135,6 @@ namespace CommandLine
             foreach (var spec in specs)
             {
                 text.Append("  --").Append(spec.Attribute.LongName);
-                if (spec.Attribute.ShortName.HasValue) text.Append(", -").Append(spec.Attribute.ShortName.Value);
                 if (spec.Attribute.Required) text.Append(" (required)");
                 if (!string.IsNullOrEmpty(spec.Attribute.HelpText)) text.Append("  ").Append(spec.Attribute.HelpText);
                 text.AppendLine();
@@ -182,12 +162,9 @@ namespace CommandLine
             public PropertyInfo Property { get; private set; }
             public OptionAttribute Attribute { get; private set; }
 
-            public bool Matches(string name, bool caseSensitive)
+            public bool Matches(string name)
             {
-                var comparison = caseSensitive ? StringComparison.Ordinal : StringComparison.OrdinalIgnoreCase;
-                if (Attribute.LongName != null && string.Equals(Attribute.LongName, name, comparison)) return true;
-                return name.Length == 1 && Attribute.ShortName.HasValue &&
-                       string.Equals(Attribute.ShortName.Value.ToString(), name, comparison);
+                return Attribute.LongName != null && string.Equals(Attribute.LongName, name, StringComparison.Ordinal);
             }
         }
     }

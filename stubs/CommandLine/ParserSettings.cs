@@ -5,18 +5,10 @@ namespace CommandLine
 {
     public sealed class ParserSettings
     {
-        public ParserSettings()
-        {
-            CaseSensitive = true;
-        }
-
         /// <summary>Where the usage text goes when parsing fails; null writes nothing.</summary>
         public TextWriter HelpWriter { get; set; }
 
         /// <summary>True lets switches that no option declares pass without failing the parse.</summary>
         public bool IgnoreUnknownArguments { get; set; }
-
-        /// <summary>Whether switch names (and enum values) must match in case.</summary>
-        public bool CaseSensitive { get; set; }
     }
 }

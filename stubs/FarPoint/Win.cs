@@ -7,7 +7,7 @@ namespace FarPoint.Win
 {
     public enum RenderStyle { Normal, Stretch, StretchAndScale, Tile }
     public enum VisualStyles { Auto, On, Off }
-    public enum ButtonTextAlign { TextBottomPictureTop, TextTopPictureBottom, TextLeftPictureRight, TextRightPictureLeft }
+    public enum ButtonTextAlign { TextBottomPictureTop, TextLeftPictureRight }
     public enum ControlType { DropDown, DropDownList, Simple }
 
     public interface IBorder { }

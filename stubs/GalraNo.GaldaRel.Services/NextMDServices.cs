@@ -24,7 +24,7 @@ namespace GalraNo.NextMD
         public void SendPatientEducation(string patientId, string docId)
         {
         }
-            // Calls of person lookup's portal menu (094). With no portal configured nothing is enrolled,
+        // Calls of person lookup's portal menu (094). With no portal configured nothing is enrolled,
         // locked, exported or sent; IsNextMDConfigured tells the callers so and they hide the menu.
         public void SetSession(string emrUserId, string emrEnterpriseId, string emrPracticeId)
         {

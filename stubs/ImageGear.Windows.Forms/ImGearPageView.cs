@@ -1,6 +1,6 @@
 // Stand-in for the imaging toolkit's Windows Forms page viewer (ImageGear.Windows.Forms.ImGearPageView),
-// which no registry serves. Holds the page it is given and draws it scaled into the control when the
-// page converts to a bitmap; the designer's scrolling settings are kept as plain values.
+// which no registry serves. Holds the page and display it is given; as a renderer it is not rebuilt, so it
+// draws no page. The designer's scrolling settings are kept as plain values.
 using System;
 using System.Drawing;
 using System.Windows.Forms;

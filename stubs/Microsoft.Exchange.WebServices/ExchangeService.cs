@@ -1,7 +1,7 @@
 // Stand-in for the Exchange Web Services managed API (an outside mail server): the server is held in this process.
 // Autodiscover finds a mailbox's service URL from the address's domain (https://autodiscover.<domain>/EWS/Exchange.asmx,
-// kept only where the redirection callback accepts it); each mailbox keeps the messages saved into its folders and
-// answers FindItems/Bind/Load/Update from what it holds, for the life of the process.
+// kept only where the redirection callback accepts it); each mailbox answers FindItems/Bind/Load/Update from the
+// messages its folders hold, for the life of the process (no mail is delivered to them here).
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -17,13 +17,13 @@ namespace Microsoft.Exchange.WebServices.Data
     public enum ExchangeVersion { Exchange2007_SP1 }
 
     [Flags]
-    public enum TraceFlags : long { None = 0, EwsRequest = 1, EwsResponse = 2, All = long.MaxValue }
+    public enum TraceFlags : long { None = 0, All = long.MaxValue }
 
     public enum WellKnownFolderName { Inbox }
 
-    public enum BasePropertySet { IdOnly, FirstClassProperties }
+    public enum BasePropertySet { IdOnly }
 
-    public enum ConflictResolutionMode { NeverOverwrite, AutoResolve, AlwaysOverwrite }
+    public enum ConflictResolutionMode { NeverOverwrite, AutoResolve }
 
     public delegate bool AutodiscoverRedirectionUrlValidationCallback(string redirectionUrl);
 
@@ -47,10 +47,8 @@ namespace Microsoft.Exchange.WebServices.Data
 
         public ExchangeService(ExchangeVersion requestedServerVersion)
         {
-            RequestedServerVersion = requestedServerVersion;
         }
 
-        public ExchangeVersion RequestedServerVersion { get; private set; }
         public bool UseDefaultCredentials { get; set; }
         public bool TraceEnabled { get; set; }
         public TraceFlags TraceFlags { get; set; }
@@ -73,16 +71,9 @@ namespace Microsoft.Exchange.WebServices.Data
         public FindItemsResults<Item> FindItems(WellKnownFolderName parentFolderName, ItemView view)
         {
             FindItemsResults<Item> results = new FindItemsResults<Item>();
-            foreach (EmailMessage message in Folder(parentFolderName).Skip(view.Offset).Take(view.PageSize))
+            foreach (EmailMessage message in Folder(parentFolderName).Take(view.PageSize))
                 results.Items.Add(message);
             return results;
-        }
-
-        internal void Save(EmailMessage message, WellKnownFolderName folder)
-        {
-            if (message.Id == null)
-                message.Id = new ItemId(Guid.NewGuid().ToString());
-            Folder(folder).Add(message);
         }
 
         internal EmailMessage Find(ItemId id)
@@ -123,7 +114,6 @@ namespace Microsoft.Exchange.WebServices.Data
     {
         public ItemView(int pageSize) { PageSize = pageSize; }
         public int PageSize { get; set; }
-        public int Offset { get; set; }
     }
 
     public class FindItemsResults<TItem>
@@ -155,11 +145,7 @@ namespace Microsoft.Exchange.WebServices.Data
     {
         public PropertySet(BasePropertySet basePropertySet, params PropertyDefinitionBase[] additionalProperties)
         {
-            BasePropertySet = basePropertySet;
-            AdditionalProperties = additionalProperties;
         }
-        public BasePropertySet BasePropertySet { get; private set; }
-        public PropertyDefinitionBase[] AdditionalProperties { get; private set; }
     }
 
     public class EmailAddress
@@ -178,7 +164,6 @@ namespace Microsoft.Exchange.WebServices.Data
         public ItemId Id { get; internal set; }
         public string Subject { get; set; }
         public List<Attachment> Attachments { get { return m_Attachments; } }
-        public bool HasAttachments { get { return m_Attachments.Count > 0; } }
 
         public void Load() { }
     }
@@ -189,12 +174,6 @@ namespace Microsoft.Exchange.WebServices.Data
 
         public EmailAddress Sender { get; set; }
         public bool IsRead { get; set; }
-
-        /// <summary>Saves the message into a folder of the service's mailbox.</summary>
-        public void Save(WellKnownFolderName parentFolderName)
-        {
-            Service.Save(this, parentFolderName);
-        }
 
         /// <summary>The message the mailbox holds under the id: the read state written by Update is the server's.</summary>
         public static EmailMessage Bind(ExchangeService service, ItemId id, PropertySet propertySet)

@@ -5,7 +5,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
     {
         LeftButton = 1,
         RightButton = 2,
-        MiddleButton = 4,
     }
 
     /// <summary>A list/combo item carrying the VB6 ItemData number beside its text.</summary>

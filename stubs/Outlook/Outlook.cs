@@ -12,9 +12,9 @@ namespace Microsoft.Office.Interop.Outlook
 {
     public enum OlItemType { olMailItem = 0, olAppointmentItem = 1, olTaskItem = 3 }
     public enum OlDefaultFolders { olFolderCalendar = 9, olFolderTasks = 13 }
-    public enum OlBusyStatus { olFree = 0, olTentative = 1, olBusy = 2, olOutOfOffice = 3 }
-    public enum OlImportance { olImportanceLow = 0, olImportanceNormal = 1, olImportanceHigh = 2 }
-    public enum OlMeetingStatus { olNonMeeting = 0, olMeeting = 1 }
+    public enum OlBusyStatus { olFree = 0, olBusy = 2 }
+    public enum OlImportance { olImportanceLow = 0, olImportanceNormal = 1 }
+    public enum OlMeetingStatus { olNonMeeting = 0 }
 
     [ProgId("Outlook.Application")]
     public class Application

@@ -18,7 +18,6 @@ namespace RegistryServices
 {
     public class RegistryServer : IDisposable
     {
-        private static readonly XNamespace Soap11 = "http://schemas.xmlsoap.org/soap/envelope/";
         private static readonly XNamespace Soap12 = "http://www.w3.org/2003/05/soap-envelope";
         private static readonly XNamespace Iis = "urn:cdc:iisb:2011";
         private static readonly XNamespace Cdph = "urn:cdph:transfer";

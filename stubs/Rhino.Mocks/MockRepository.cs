@@ -23,7 +23,7 @@ namespace Rhino.Mocks
         private static T Create<T>(bool isStub, object[] argumentsForConstructor) where T : class
         {
             Type type = typeof(T);
-            MockState state = new MockState(type, isStub);
+            MockState state = new MockState(isStub);
             MockInterceptor interceptor = new MockInterceptor(state);
             object proxy;
             if (type.IsInterface)

@@ -16,13 +16,10 @@ namespace Rhino.Mocks
         private readonly Dictionary<string, object> propertyValues = new Dictionary<string, object>();
         private readonly Dictionary<string, Delegate> eventHandlers = new Dictionary<string, Delegate>();
 
-        internal MockState(Type mockedType, bool isStub)
+        internal MockState(bool isStub)
         {
-            MockedType = mockedType;
             IsStub = isStub;
         }
-
-        internal Type MockedType { get; private set; }
 
         internal bool IsStub { get; private set; }
 

@@ -11,8 +11,7 @@ namespace SharpBits.Base
     public enum JobType
     {
         Download = 0,
-        Upload,
-        UploadReply
+        Upload
     }
 
     public enum JobState
@@ -22,7 +21,6 @@ namespace SharpBits.Base
         Transferring,
         Suspended,
         Error,
-        TransientError,
         Transferred,
         Acknowledged,
         Cancelled

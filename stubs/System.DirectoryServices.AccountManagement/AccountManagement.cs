@@ -10,19 +10,15 @@ namespace System.DirectoryServices.AccountManagement
     public enum ContextType
     {
         Machine = 0,
-        Domain = 1,
-        ApplicationDirectory = 2
+        Domain = 1
     }
 
     [Flags]
     public enum ContextOptions
     {
         Negotiate = 1,
-        SimpleBind = 2,
-        SecureSocketLayer = 4,
         Signing = 8,
-        Sealing = 16,
-        ServerBind = 32
+        Sealing = 16
     }
 
     public class PrincipalException : Exception
@@ -133,12 +129,7 @@ namespace System.DirectoryServices.AccountManagement
 
     public class PrincipalSearchResult<T> : IEnumerable<T>, IDisposable
     {
-        private readonly List<T> m_items;
-
-        internal PrincipalSearchResult(IEnumerable<T> items)
-        {
-            m_items = new List<T>(items);
-        }
+        private readonly List<T> m_items = new List<T>();
 
         public IEnumerator<T> GetEnumerator() { return m_items.GetEnumerator(); }
         IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }

@@ -16,9 +16,7 @@ namespace TLI
         INVOKE_FUNC = 1,
         INVOKE_PROPERTYGET = 2,
         INVOKE_PROPERTYPUT = 4,
-        INVOKE_PROPERTYPUTREF = 8,
-        INVOKE_EVENTFUNC = 16,
-        INVOKE_CONST = 32
+        INVOKE_PROPERTYPUTREF = 8
     }
 
     [ProgId("TLI.TLIApplication")]

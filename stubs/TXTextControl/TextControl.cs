@@ -11,11 +11,11 @@ namespace TXTextControl
 {
     public enum EditMode { Edit = 0, ReadAndSelect = 1, ReadOnly = 2 }
     public enum StringStreamType { RichTextFormat = 5, PlainText = 1, HTMLFormat = 6 }
-    public enum ImageSaveMode { SaveAsData = 0, SaveAsFileReference = 1, ExcludeImageFromStream = 2 }
-    public enum ImageInsertionMode { AsCharacter = 0, DisplaceText = 1, AboveTheText = 2, BelowTheText = 3 }
+    public enum ImageSaveMode { SaveAsData = 0, ExcludeImageFromStream = 2 }
+    public enum ImageInsertionMode { AsCharacter = 0, DisplaceText = 1 }
     public enum InsertionMode { Insert = 0, Overwrite = 1 }
-    public enum ViewMode { Normal = 0, PageView = 1, SimpleControl = 2 }
-    public enum FontUnderlineStyle { None = 0, SingleLine = 1, DoubleLine = 2 }
+    public enum ViewMode { Normal = 0, PageView = 1 }
+    public enum FontUnderlineStyle { None = 0, SingleLine = 1 }
     public delegate void TextFieldEventHandler(object sender, TextFieldEventArgs e);
     public enum MeasuringUnit { Twips = 0, Points = 1, Centimeters = 2, Inches = 3, Millimeters = 4 }
 
@@ -119,6 +119,19 @@ namespace TXTextControl
             Save(out text, type, null);
         }
 
+        /// <summary>Tells of the caret entering or leaving a merge field.</summary>
+        protected override void OnSelectionChanged(EventArgs e)
+        {
+            base.OnSelectionChanged(e);
+            TextField at = TextFields.At(SelectionStart);
+            if (at == _currentField) return;
+            TextField left = _currentField;
+            _currentField = at;
+            if (left != null) OnTextFieldLeft(left);
+            if (at != null) OnTextFieldEntered(at);
+        }
+        private TextField _currentField;
+
         internal void OnTextFieldEntered(TextField f) { if (TextFieldEntered != null) TextFieldEntered(this, new TextFieldEventArgs(f)); }
         internal void OnTextFieldLeft(TextField f) { if (TextFieldLeft != null) TextFieldLeft(this, new TextFieldEventArgs(f)); }
     }
@@ -201,6 +214,13 @@ namespace TXTextControl
         }
 
         internal void Clear() { _fields.Clear(); }
+
+        internal TextField At(int position)
+        {
+            foreach (var f in _fields)
+                if (position >= f.Start && position < f.Start + f.Length) return f;
+            return null;
+        }
 
         internal void Shift(TextField changed, int delta, int from = -1)
         {
@@ -298,8 +318,7 @@ namespace TXTextControl
     public class Image
     {
         public Image() { }
-        public Image(System.Drawing.Image image) { NativeImage = image; }
-        public System.Drawing.Image NativeImage { get; private set; }
+        public Image(System.Drawing.Image image) { }
         public bool Sizeable { get; set; }
         public bool Moveable { get; set; }
         public int VerticalScaling { get; set; }

@@ -15,12 +15,9 @@ namespace signotec.STPadLibNet
 
     public class STPadException : Exception
     {
-        public STPadException(string message, int errorCode) : base(message)
+        public STPadException(string message) : base(message)
         {
-            ErrorCode = errorCode;
         }
-
-        public int ErrorCode { get; private set; }
     }
 
     public class SensorHotSpotPressedEventArgs : EventArgs
@@ -92,7 +89,7 @@ namespace signotec.STPadLibNet
         public void DeviceGetInfo(ref string name, ref int type, int index)
         {
             if (!Plugged || index != 0)
-                throw new STPadException("No device at index " + index + ".", -3);
+                throw new STPadException("No device at index " + index + ".");
             name = SimulatedPad.Name;
             type = SimulatedPad.Type;
         }
@@ -106,7 +103,7 @@ namespace signotec.STPadLibNet
         public void DeviceOpen(int index)
         {
             if (!Plugged || index != 0)
-                throw new STPadException("The device could not be opened.", -3);
+                throw new STPadException("The device could not be opened.");
             m_Open = true;
             m_HotSpots.Clear();
             lock (SimulatedPad.Open)
@@ -124,7 +121,7 @@ namespace signotec.STPadLibNet
         private void CheckOpen()
         {
             if (!m_Open)
-                throw new STPadException("The device is not open.", -5);
+                throw new STPadException("The device is not open.");
         }
 
         /// <summary>Display size: the 8-inch pads (types 1, 2) 320 x 160, the 10-inch ones 640 x 400.</summary>

@@ -7,7 +7,7 @@ namespace TiffCodecs
 {
 	partial class ByteStripBuffer : TiffCodec.TileCodec
 	{
-		public ByteStripBuffer(ImGearDIB dib, TiffCodec.TiffHeader header, ConversionEncoder encoder)
+		public ByteStripBuffer(ImGearDIB dib, TiffCodec.TiffHeader header, RowEncoder encoder)
 		{
 		    this.a = dib;
 
@@ -19,10 +19,10 @@ namespace TiffCodecs
 	    // Row size in bytes rounded to whole bytes, e.g. 100 pixels * 3 samples * 8 bits gives 300
 	    // bytes. Tiled images use the tile width instead of the image width.
 	    if(!header.Tiled)
-		qw = PixelMath.l(dib.Width * header.SamplesPerPixel *
+		qw = MathHelper.CeilDiv(dib.Width * header.SamplesPerPixel *
 			     header.BitsPerSample[0],8);
 	    else
-                qw = PixelMath.l(header.TileWidth * header.SamplesPerPixel *
+                qw = MathHelper.CeilDiv(header.TileWidth * header.SamplesPerPixel *
 			      header.BitsPerSample[0], 8);
 
 			qx = new byte[qw];

@@ -7,7 +7,7 @@ namespace TiffCodecs
 {
 	internal partial class ByteTileEncoder : TiffCodec.TileCodec
 	{
-		public ByteTileEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, ConversionEncoder encoder)
+		public ByteTileEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, RowEncoder encoder)
 		{
 		    this.a = dib;
 
@@ -34,7 +34,7 @@ namespace TiffCodecs
 				// Padding rows below the image still go to the encoder, so every tile has exactly
 				// RowsPerStrip rows.
 				if (yRow < this.a.Height)
-				    TiffCodec.a(re,this.a,rf,yRow,stream.a(),xStart,xCount);
+				    TiffCodec.a(re,this.a,rf,yRow,stream.ByteOrder,xStart,xCount);
 			    // Unlike the planar version, the encoder is called without a null check, so this
 			    // class needs one.
 			    rg.EncodeAndWriteRow(stream, rf, 0, nPixelN);

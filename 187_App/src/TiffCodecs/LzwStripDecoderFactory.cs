@@ -12,11 +12,11 @@ namespace TiffCodecs
     {
         #region Creator methods
 
-        public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, IStripDecoderHost decoder)
+        public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, RowDecoder decoder)
         {
-            // DibBuffer targets get the planar-capable reader. Other targets are written row by
+            // ArrayDIB targets get the planar-capable reader. Other targets are written row by
             // row.
-            if (dib is DibBuffer)
+            if (dib is ArrayDIB)
                 return new PlanarLzwStripReader(dib, header, stream);
             else
                 return new LzwStripReader(dib, header, stream);

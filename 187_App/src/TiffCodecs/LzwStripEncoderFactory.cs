@@ -10,7 +10,7 @@ namespace TiffCodecs
     internal class LzwStripEncoderFactory : TiffCodec.TileCodecFactory
     {
         #region Creator methods
-        public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, ConversionResult convInfo, ConversionEncoder encoder)
+        public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, ConversionResult convInfo, RowEncoder encoder)
         {
             // The stream and the encoder are not used; the writer needs only the image, the header
             // and the conversion info.

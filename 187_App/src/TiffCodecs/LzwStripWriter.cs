@@ -38,13 +38,13 @@ namespace TiffCodecs
                 case 16:
                     // The 16-bit case converts the row to shorts, takes the differences, and then
                     // writes the result back into li in byte order lk.
-                    temp16 = ArrayHelper.a(temp.Length / 2, temp, 0, BinaryValueHelper.a() != lk ? lk : BinaryValueHelper.a());
+                    temp16 = ArrayResizer.a(temp.Length / 2, temp, 0, ByteConverter.NativeEndian != lk ? lk : ByteConverter.NativeEndian);
                     for (j = chN / 2 - 1; j >= (chC * 2 - 1); j -= chC)
                         for (int x = 0; x < chC; x++)
                         {
                             temp16[j - x] -= temp16[(j - x) - chC];
                         }
-                    temp = ArrayHelper.a(temp16.Length * 2, temp16, 0, lk);
+                    temp = ArrayResizer.a(temp16.Length * 2, temp16, 0, lk);
                     System.Array.Copy(temp, 0, li, 0, Math.Min(temp.Length, li.Length));
                     break;
                 default:
@@ -106,12 +106,12 @@ namespace TiffCodecs
             int i = 0;
             // The byte order is taken from the output stream before filling, because 16-bit rows
             // are serialized in that order.
-            lk = stream.a();
+            lk = stream.ByteOrder;
 
             // A new encoder and memory stream are created for each tile, so every strip is
             // compressed independently.
             lf = new LzwEncoder(8, false);
-            ll = EndianStream.a();
+            ll = EndianStream.CreateTempStream();
             i = lm.Invoke(startRow, xStart, xCount, plane);
 
             lf.Encode(lj, ll);

@@ -7,7 +7,7 @@ namespace TiffCodecs
 {
 	internal partial class PlanarByteTileEncoder : TiffCodec.TileCodec
 	{
-		public PlanarByteTileEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, ConversionEncoder encoder)
+		public PlanarByteTileEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, RowEncoder encoder)
 		{
 		    this.a = dib;
 
@@ -36,10 +36,10 @@ namespace TiffCodecs
 				if (yRow < this.a.Height)
 				{
 				    if(rd)
-					TiffCodec.a(qz, this.a, ra, yRow, stream.a(),
+					TiffCodec.a(qz, this.a, ra, yRow, stream.ByteOrder,
 						       xStart, xCount, plane);
 				    else
-		                    TiffCodec.a(qz,this.a,ra,yRow,stream.a(),
+		                    TiffCodec.a(qz,this.a,ra,yRow,stream.ByteOrder,
 						       xStart,xCount);
 				}
 			    // With no encoder, rows are still converted and counted but nothing is written.

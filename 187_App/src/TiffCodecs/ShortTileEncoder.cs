@@ -8,7 +8,7 @@ namespace TiffCodecs
 {
 	internal partial class ShortTileEncoder : TiffCodec.TileCodec
 	{
-		public ShortTileEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, ConversionEncoder encoder)
+		public ShortTileEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, RowEncoder encoder)
 		{
 		    this.a = dib;
 
@@ -40,10 +40,10 @@ namespace TiffCodecs
 				// runs, so padding rows repeat the last converted row.
 				if (yRow < this.a.Height)
 				    if(rn)
-					TiffCodec.a(rj,this.a,(Array)rk,yRow,stream.a(),xStart,
+					TiffCodec.a(rj,this.a,(Array)rk,yRow,stream.ByteOrder,xStart,
 								       xCount, plane);
 				    	else
-		                    		TiffCodec.a(rj,this.a,(Array)rk,yRow,stream.a(),
+		                    		TiffCodec.a(rj,this.a,(Array)rk,yRow,stream.ByteOrder,
 						xStart, xCount);
 				
 			    // The encoder is called without a null check, so this class needs one.

@@ -22,7 +22,7 @@ namespace TiffCodecs
 		/// <param name="decoder">
 		/// This is the decoder to be used for decompression.
 		/// </param>
-		public StripDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, IStripDecoderHost decoder)
+		public StripDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, RowDecoder decoder)
 		{
 		    // Only the header's first BitsPerSample entry sizes the row buffer, so every sample is
 		    // assumed to share that bit depth.
@@ -74,10 +74,10 @@ namespace TiffCodecs
 				// pixels directly on the dib. 
 				if (confPlanar)
 			            TiffCodec.CopyDecodedShortsWithOffset(qq, this.a, qr, 0, count, row, 
-					    stream.a(), plane);
+					    stream.ByteOrder, plane);
 				else	// set the pixel on the dib
         	                    TiffCodec.CopyDecodedShorts(qq, this.a, qr, 0, count, 
-					    row, stream.a());	    
+					    row, stream.ByteOrder);	    
 			}
 
 	                // The next strip should start at this row; it equals startRow plus the number

@@ -15,7 +15,7 @@ namespace TiffCodecs
 		public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, Codecs.RowDecoder decoder)
 		{
 			TiffCodec.StripCodec result = null;
-			stream.a(IGByteOrder.LSB_FIRST);
+			stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			switch (header.Compression)
 			{
 			case ImGearTIFFCompression.JPEG:
@@ -25,7 +25,7 @@ namespace TiffCodecs
 				result = new SingleStripJpegDecoder(dib, header, stream);
 				break;
 			default:
-				ImGearException.ThrowError(ImGearErrorCodes.UNSUPPORTED_INPUT_FORMAT);
+				ImGearException.ThrowError(ImGearErrorCodes.CANT_DETECT_FORMAT);
 				break;
 			}
 			return result;
@@ -58,7 +58,7 @@ namespace TiffCodecs
 	{
 		public static JpegStripDecoder SelectDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream)
 		{
-			if (header.LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT) != null || TiffCodec.IsJpegMarkerAt(stream, header.StripOffsets[0]))
+			if (header.LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE) != null || TiffCodec.IsJpegMarkerAt(stream, header.StripOffsets[0]))
 			{
 				if (header.StripOffsets.Length == 1)
 				{
@@ -74,11 +74,11 @@ namespace TiffCodecs
 
 		private static bool IsSoiAt(EndianStream stream, int offset)
 		{
-			stream.Seek((long)offset, IGSeekOrigin.SEEK_SET);
-			JPEGMarker jPEGMarker = (JPEGMarker)stream.a();
+			stream.Seek((long)offset, IGSeekOrigin.BEGIN);
+			JPEGMarker jPEGMarker = (JPEGMarker)stream.ReadInt16();
 			if (jPEGMarker == JPEGMarker.SOI)
 			{
-				stream.Seek(-2L, IGSeekOrigin.SEEK_CUR);
+				stream.Seek(-2L, IGSeekOrigin.CURRENT);
 				return true;
 			}
 			return false;
@@ -88,7 +88,7 @@ namespace TiffCodecs
 	{
 		public SingleStripJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream)
 		{
-			this.ui = (DibBuffer)dib;
+			this.ui = (ArrayDIB)dib;
 			this.uj = header;
 			int num;
 			if (header.JPEGInterchangeFormat != 0)
@@ -99,7 +99,7 @@ namespace TiffCodecs
 			{
 				num = header.StripOffsets[0];
 			}
-			stream.Seek((long)num, IGSeekOrigin.SEEK_SET);
+			stream.Seek((long)num, IGSeekOrigin.BEGIN);
 			this.uk = this.ParseHeaders(stream, header);
 			if (this.uk.JFIF != null && this.uk.SOF.nativeColorSpace != JpegFormat.JPEGNativeColorSpaces.Gray && this.uk.SOF.nativeColorSpace != JpegFormat.JPEGNativeColorSpaces.AdobeCMYK && this.uk.JpegType != JpegFormat.JPEGType.LOSSLESS)
 			{
@@ -112,7 +112,7 @@ namespace TiffCodecs
 				{
 					this.uj.RowsPerStrip = TiffCodec.ToInt(imGearMetadataLeaf.Data);
 				}
-				this.b = new DibBuffer(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
+				this.b = new ArrayDIB(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
 			}
 		}
 
@@ -132,30 +132,30 @@ namespace TiffCodecs
 			if (leaf != null && leaf.Data is Array)
 			{
 				byte[] array = leaf.Data as byte[];
-				EndianStream tableStream = EndianStream.a(array, 0, array.Length, IGStreamAccess.SA_READ);
-				tableStream.a(IGByteOrder.LSB_FIRST);
+				EndianStream tableStream = EndianStream.OpenBuffer(array, 0, array.Length, IGStreamAccess.READ);
+				tableStream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 				this.ReadSegments(tableStream, reader);
 			}
-			stream.a(IGByteOrder.LSB_FIRST);
+			stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			this.ReadSegments(stream, reader);
 		}
 
 		public JpegFormat.y ParseHeaders(EndianStream stream, TiffCodec.TiffHeader header)
 		{
 			JpegFormat.y reader = new JpegFormat.y();
-			reader.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.JPEG, 46);
+			reader.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.JPG, 46);
 			this.ReadTables(stream, header, reader);
 			if (reader.SOF == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.REQUIRED_MARKER_MISSING, "SOF segment is not present");
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "SOF segment is not present");
 			}
 			if (reader.SOF.Marker == JPEGMarker.SOF2)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.UNSUPPORTED_FORMAT_OPTIONS, "Progressive TIFF-JPEG reading is not implemented yet.");
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Progressive TIFF-JPEG reading is not implemented yet.");
 			}
 			if (reader.SOS == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.REQUIRED_MARKER_MISSING, "SOS segment is not present");
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "SOS segment is not present");
 			}
 			if (header.options.ReadJPEGasYCBCR)
 			{
@@ -171,7 +171,7 @@ namespace TiffCodecs
 				case ImGearPhotoInterpretations.YCBCR:
 					reader.SOF.nativeColorSpace = JpegFormat.JPEGNativeColorSpaces.YCbCr;
 					break;
-				case ImGearPhotoInterpretations.SEPARATED:
+				case ImGearPhotoInterpretations.CMYK:
 					reader.SOF.nativeColorSpace = JpegFormat.JPEGNativeColorSpaces.AdobeCMYK;
 					break;
 				}
@@ -187,7 +187,7 @@ namespace TiffCodecs
 			if (b == 255 && b2 == 216)
 			{
 				this.uk = this.ParseHeaders(stream, this.uj);
-				stream.Seek((long)this.uk.SOS.OffsetAfterHeader, IGSeekOrigin.SEEK_SET);
+				stream.Seek((long)this.uk.SOS.OffsetAfterHeader, IGSeekOrigin.BEGIN);
 				if (this.uk.JFIF != null && this.uk.SOF.nativeColorSpace != JpegFormat.JPEGNativeColorSpaces.Gray && this.uk.SOF.nativeColorSpace != JpegFormat.JPEGNativeColorSpaces.AdobeCMYK)
 				{
 					this.uk.SOF.nativeColorSpace = JpegFormat.JPEGNativeColorSpaces.YCbCr;
@@ -196,7 +196,7 @@ namespace TiffCodecs
 			}
 			else
 			{
-				stream.Seek(position, IGSeekOrigin.SEEK_SET);
+				stream.Seek(position, IGSeekOrigin.BEGIN);
 			}
 		}
 
@@ -220,7 +220,7 @@ namespace TiffCodecs
 			}
 			else
 			{
-				stream.Seek((long)this.uk.SOS.OffsetAfterHeader, IGSeekOrigin.SEEK_SET);
+				stream.Seek((long)this.uk.SOS.OffsetAfterHeader, IGSeekOrigin.BEGIN);
 				JpegFormat.c(this.ui, stream, this.uk);
 			}
 			return startRow + num;
@@ -230,27 +230,27 @@ namespace TiffCodecs
 	{
 		public InterchangeJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream)
 		{
-			this.ul = (DibBuffer)dib;
+			this.ul = (ArrayDIB)dib;
 			this.um = header;
 			this.un = this.SeekAndParseHeaders(stream, header);
 			if (this.un.SOF == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.REQUIRED_MARKER_MISSING, "SOF segment is not present");
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "SOF segment is not present");
 			}
 			if (this.un.SOF.Marker == JPEGMarker.SOF2)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.UNSUPPORTED_FORMAT_OPTIONS, "Progressive TIFF-JPEG reading is not implemented yet.");
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Progressive TIFF-JPEG reading is not implemented yet.");
 			}
 			if (this.un.SOS == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.REQUIRED_MARKER_MISSING, "SOS segment is not present");
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "SOS segment is not present");
 			}
 			ImGearMetadataLeaf imGearMetadataLeaf = this.um.LookUpTag(ImGearTIFTagIDs.ROWS_PER_STRIP);
 			if (imGearMetadataLeaf != null)
 			{
 				this.um.RowsPerStrip = TiffCodec.ToInt(imGearMetadataLeaf.Data);
 			}
-			this.b = new DibBuffer(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
+			this.b = new ArrayDIB(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
 		}
 
 		public override int LoadStrip(EndianStream stream, int startRow, int plane)
@@ -273,7 +273,7 @@ namespace TiffCodecs
 					7,
 					0
 				};
-				byte[] array2 = stream.c(array.Length);
+				byte[] array2 = stream.ReadBytes(array.Length);
 				bool flag = true;
 				for (int i = 0; i < array.Length; i++)
 				{
@@ -281,9 +281,9 @@ namespace TiffCodecs
 				}
 				if (!flag)
 				{
-					stream.Seek((long)(-(long)array.Length), IGSeekOrigin.SEEK_CUR);
+					stream.Seek((long)(-(long)array.Length), IGSeekOrigin.CURRENT);
 				}
-				stream.Seek((long)this.un.SOS.OffsetAfterHeader, IGSeekOrigin.SEEK_SET);
+				stream.Seek((long)this.un.SOS.OffsetAfterHeader, IGSeekOrigin.BEGIN);
 			}
 			JpegFormat.c(this.b, stream, this.un);
 			ImGearArrayRef raster = this.b.GetRaster(0);
@@ -297,9 +297,9 @@ namespace TiffCodecs
 
 		private JpegFormat.y ReadHeaders(EndianStream stream, int stripOffset)
 		{
-			stream.a(IGByteOrder.LSB_FIRST);
+			stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			JpegFormat.y reader = new JpegFormat.y();
-			reader.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.JPEG, 46);
+			reader.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.JPG, 46);
 			reader.ReadSOI(stream);
 			JpegFormat.FormatBase item;
 			do
@@ -309,7 +309,7 @@ namespace TiffCodecs
 			while (item.Marker != JPEGMarker.EOI && item.Marker != JPEGMarker.SOS);
 			if (reader.SOS == null)
 			{
-				stream.Seek((long)stripOffset, IGSeekOrigin.SEEK_SET);
+				stream.Seek((long)stripOffset, IGSeekOrigin.BEGIN);
 				item = reader.ReadSegment(stream);
 			}
 			return reader;
@@ -317,7 +317,7 @@ namespace TiffCodecs
 
 		public JpegFormat.y SeekAndParseHeaders(EndianStream stream, TiffCodec.TiffHeader header)
 		{
-			stream.Seek((long)header.JPEGInterchangeFormat, IGSeekOrigin.SEEK_SET);
+			stream.Seek((long)header.JPEGInterchangeFormat, IGSeekOrigin.BEGIN);
 			new JpegFormat();
 			return this.ReadHeaders(stream, header.StripOffsets[0]);
 		}
@@ -326,12 +326,12 @@ namespace TiffCodecs
 	{
 		public SynthesizedJpegDecoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream)
 		{
-			this.uo = (DibBuffer)dib;
+			this.uo = (ArrayDIB)dib;
 			this.up = header;
 			this.uq = this.SynthesizeHeaders(stream, header);
 			if (this.up.StripOffsets.Length > 1)
 			{
-				this.b = new DibBuffer(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
+				this.b = new ArrayDIB(header.Width, Math.Min(header.RowsPerStrip, header.Height), dib.ColorSpace, dib.ChannelDepths, true);
 			}
 		}
 
@@ -365,7 +365,7 @@ namespace TiffCodecs
 					7,
 					0
 				};
-				byte[] array4 = stream.c(array3.Length);
+				byte[] array4 = stream.ReadBytes(array3.Length);
 				bool flag = true;
 				for (int i = 0; i < array3.Length; i++)
 				{
@@ -373,7 +373,7 @@ namespace TiffCodecs
 				}
 				if (!flag)
 				{
-					stream.Seek((long)(-(long)array3.Length), IGSeekOrigin.SEEK_CUR);
+					stream.Seek((long)(-(long)array3.Length), IGSeekOrigin.CURRENT);
 				}
 				JpegFormat.c(this.uo, stream, this.uq);
 			}
@@ -420,7 +420,7 @@ namespace TiffCodecs
 					for (int j = 0; j < array3.Length; j++)
 					{
 						array4[j] = new int[64];
-						stream.Seek((long)array3[j], IGSeekOrigin.SEEK_SET);
+						stream.Seek((long)array3[j], IGSeekOrigin.BEGIN);
 						for (int k = 0; k < 64; k++)
 						{
 							array4[j][k] = stream.ReadByte();
@@ -452,7 +452,7 @@ namespace TiffCodecs
 				}
 			}
 			reader.DHT = new JpegFormat.ae(array7, array8);
-			imGearMetadataLeaf = this.up.LookUpTag(ImGearTIFTagIDs.RESTART_INTERVAL);
+			imGearMetadataLeaf = this.up.LookUpTag(ImGearTIFTagIDs.JPEG_RESTART_INTERVAL);
 			if (imGearMetadataLeaf != null)
 			{
 				int restartInterval = TiffCodec.ToInt(imGearMetadataLeaf);
@@ -475,7 +475,7 @@ namespace TiffCodecs
 			JpegFormat.ae.af[] array = new JpegFormat.ae.af[offsets.Length];
 			for (int i = 0; i < offsets.Length; i++)
 			{
-				stream.Seek((long)offsets[i], IGSeekOrigin.SEEK_SET);
+				stream.Seek((long)offsets[i], IGSeekOrigin.BEGIN);
 				array[i] = JpegFormat.ae.ReadTable(stream, tableClass, i);
 			}
 			return array;
@@ -487,21 +487,21 @@ namespace TiffCodecs
 		{
 			if (convInfo == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.INCOMPATIBLE_DATA_FORMAT, "The image is incompatible with the output format and/or compression.", 46, 0);
+				ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", 46, 0);
 			}
-			IGByteOrder iGColorOrder = stream.a();
-			stream.a(IGByteOrder.LSB_FIRST);
+			IGByteOrder iGColorOrder = stream.ByteOrder;
+			stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			this.uw = new JpegFormat.y();
 			this.uw.InitFieldsFromPage(page, convInfo, this.uu);
-			stream.PageCollectionBase((ushort)JPEGMarker.SOI);
+			stream.WriteUInt16((ushort)JPEGMarker.SOI);
 			JpegFormat.a(this.uw, stream, (ImGearMetadataHead)null);
 			if (this.us.Compression == ImGearTIFFCompression.JPEG)
 			{
 				this.us.StripOffsets[0] = (int)stream.Position;
 			}
 			JpegFormat.a(this.uw, stream, this.ut);
-			stream.PageCollectionBase((ushort)JPEGMarker.EOI);
-			stream.a(iGColorOrder);
+			stream.WriteUInt16((ushort)JPEGMarker.EOI);
+			stream.ByteOrder = iGColorOrder;
 		}
 
 		private void EncodeBuffer(EndianStream stream)
@@ -524,7 +524,7 @@ namespace TiffCodecs
 			ImGearArrayRef raster;
 			ImGearArrayRef imGearArrayRef = this.ut.GetRaster(0);
 			int num2 = 0;
-			IGByteOrder iGColorOrder = stream.a();
+			IGByteOrder iGColorOrder = stream.ByteOrder;
 			long position = stream.Position;
 			for (int i = 0; i < this.uv; i++)
 			{
@@ -542,7 +542,7 @@ namespace TiffCodecs
 			{
 				this.us.UpdateJPEGTags(this.uw, position, stream.Position - position);
 			}
-			stream.a(iGColorOrder);
+			stream.ByteOrder = iGColorOrder;
 			return num;
 		}
 	}

@@ -29,14 +29,14 @@ namespace TiffCodecs {
 				if (IsPlanar)
 				{
 					TiffCodec.CopyDecodedBytesWhole(header, dib, bitArray, i,
-						stream.GetByteOrder(),
+						stream.ByteOrder,
 						plane);
 
 				}
 				else
 				{
 					TiffCodec.CopyDecodedBytes(header, dib, bitArray, 0, size, i,
-						stream.GetByteOrder());
+						stream.ByteOrder);
 				}
 			}
 			return i;

@@ -22,42 +22,42 @@ internal class DeflateStripDecoder : TiffCodec.StripCodec {
  private RowCopier copyRow;
 
  private void CopyBilevelRow(ImGearDIB dib, int row, byte[] data, int plane) {
-  DibRowWriter rowDib = (DibRowWriter) dib;
-  int[] pixels = PixelConverter.CreateRow(dib.Width);
-  PixelConverter.UnpackBits(data, 0, pixels, dib.Width);
-  rowDib.Rows[row] = PixelConverter.PackRow(pixels);
+  RunLengthDib rowDib = (RunLengthDib) dib;
+  int[] pixels = PixelStorage.CreateRowBuffer(dib.Width);
+  PixelStorage.a(data, 0, pixels, dib.Width);
+  rowDib.RowRuns[row] = PixelStorage.PackRow(pixels);
  }
 
  private void CopyByteRow(ImGearDIB dib, int row, byte[] data, int plane) {
-  DibBuffer planarDib = (DibBuffer) dib;
+  ArrayDIB planarDib = (ArrayDIB) dib;
   ImGearArrayRef raster = ((ImGearDIB) planarDib).GetRaster(row);
   byte[] content = (byte[]) raster.Content;
   if (planar)
-   TiffCodec.CopyDecodedBytesWhole(stripHeader, planarDib, data, row, input.GetByteOrder(), plane);
+   TiffCodec.CopyDecodedBytesWhole(stripHeader, planarDib, data, row, input.ByteOrder, plane);
   else
-   TiffCodec.CopyDecodedBytes(stripHeader, planarDib, data, 0, data.Length, row, input.GetByteOrder());
+   TiffCodec.CopyDecodedBytes(stripHeader, planarDib, data, 0, data.Length, row, input.ByteOrder);
  }
 
  private void CopyTwelveBitRow(ImGearDIB dib, int row, byte[] data, int plane) {
-  DibBuffer planarDib = (DibBuffer) dib;
+  ArrayDIB planarDib = (ArrayDIB) dib;
   ImGearArrayRef raster = ((ImGearDIB) planarDib).GetRaster(row);
   short[] content = (short[]) raster.Content;
   if (planar)
-   TiffCodec.CopyDecodedBytesWhole(stripHeader, planarDib, data, row, input.GetByteOrder(), plane);
+   TiffCodec.CopyDecodedBytesWhole(stripHeader, planarDib, data, row, input.ByteOrder, plane);
   else
-   TiffCodec.CopyDecodedBytes(stripHeader, planarDib, data, 0, data.Length, row, input.GetByteOrder());
+   TiffCodec.CopyDecodedBytes(stripHeader, planarDib, data, 0, data.Length, row, input.ByteOrder);
  }
 
  private void CopyWordRow(ImGearDIB dib, int row, byte[] data, int plane) {
-  DibBuffer planarDib = (DibBuffer) dib;
+  ArrayDIB planarDib = (ArrayDIB) dib;
   ImGearArrayRef raster = ((ImGearDIB) planarDib).GetRaster(row);
   if (planar) {
-   short[] words = ArrayHelper.ToShorts(data.Length / 2, data, 0, (IGByteOrder) 0);
-   TiffCodec.CopyDecodedShortsWithOffset(stripHeader, planarDib, words, 0, data.Length / 2, row, input.GetByteOrder(), plane);
+   short[] words = ArrayResizer.a(data.Length / 2, data, 0, (IGByteOrder) 0);
+   TiffCodec.CopyDecodedShortsWithOffset(stripHeader, planarDib, words, 0, data.Length / 2, row, input.ByteOrder, plane);
   } else {
    short[] content = (short[]) raster.Content;
    for (int i = 0; i < data.Length / 2; ++i)
-    content[raster.Offset + i] = BinaryValueHelper.ToShort(data, 2 * i, BinaryValueHelper.DefaultOrder());
+    content[raster.Offset + i] = ByteConverter.ReadInt16(data, 2 * i, ByteConverter.NativeEndian);
   }
  }
 
@@ -155,7 +155,7 @@ internal class DeflateStripDecoder : TiffCodec.StripCodec {
   rowsPerStrip = header.RowsPerStrip;
   input = stream;
   predictor = header.Predictor;
-  rowBytes = PixelMath.CeilingDivide(dib.Width * header.SamplesPerPixel * header.BitsPerSample[0], 8);
+  rowBytes = MathHelper.CeilDiv(dib.Width * header.SamplesPerPixel * header.BitsPerSample[0], 8);
   // Planar rows hold one channel, so the bit depth is divided by the channel count; rounded up to
   // whole bytes, e.g. width 10 at 24 bits planar over 3 channels gives 10 bytes.
   rowBuffer = new byte[stripHeader.Width * targetDib.BitDepth / (header.PlanarConfig == TiffCodec.TiffPlanarConfigurations.PLANAR ? targetDib.ChannelCount : 1) + 7 >> 3];

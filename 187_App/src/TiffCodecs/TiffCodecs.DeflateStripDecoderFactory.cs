@@ -15,7 +15,7 @@ internal class DeflateStripDecoderFactory : TiffCodec.StripCodecFactory {
  /// <summary>
  /// The host argument is ignored; every strip is read by a new DeflateStripDecoder.
  /// </summary>
- public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, DecoderHost decoder) {
+ public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, RowDecoder decoder) {
   return new DeflateStripDecoder(dib, header, stream);
  }
 }

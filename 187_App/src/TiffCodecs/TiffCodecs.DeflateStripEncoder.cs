@@ -99,7 +99,7 @@ internal partial class DeflateStripEncoder : TiffCodec.TileCodec {
   this.xStart = xStart;
   this.xCount = xCount;
   this.plane = plane;
-  byteOrder = stream.GetByteOrder();
+  byteOrder = stream.ByteOrder;
   writeBlockSize = 1000;
   WriteStrip(stream, 0, ref headerPosition);
   // Returns the image row reached so far, which the caller uses to place the next tile or strip.

@@ -12,7 +12,7 @@ internal class DeflateStripEncoderFactory : TiffCodec.TileCodecFactory {
   get { return TiffCodec.StripCodecType.Deflate; }
  }
 
- public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, ConversionResult convInfo, RowEncoderHost encoder) {
+ public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, ConversionResult convInfo, RowEncoder encoder) {
   // Rows are always handed to the deflate encoder through an uncompressed row encoder, whatever
   // encoder host is passed.
   return new DeflateStripEncoder(dib, header, new TiffCodec.UncompressedRowEncoder(), convInfo);

@@ -9,12 +9,12 @@ namespace TiffCodecs {
 	internal partial class TiffGenericStripCodec : TiffCodec.StripCodec	{
 		public TiffGenericStripCodec(ImGearDIB dib, TiffCodec.TiffHeader header,
 			RowDecoder decoder) {
-			this.dib = (DibRowWriter)dib;
+			this.dib = (RunLengthDib)dib;
 			this.header = header;
 			this.decoder = decoder;
 			rowsPerStrip = header.RowsPerStrip;
 
-			rowSize = PixelConverter.CreateRow(dib.Width); 
+			rowSize = PixelStorage.CreateRowBuffer(dib.Width); 
 			bitArray = (byte[])(Array)TiffCodec.CreateStripBuffer(this.dib,
 				header.TileWidth, header.BitsPerSample[0],
 				header.SamplesPerPixel, false);
@@ -32,9 +32,9 @@ namespace TiffCodecs {
 
 				TiffCodec.InvertAndReverseFillOrder(header, bitArray, 0, size);
 
-				PixelConverter.ConvertRow(bitArray, 0, rowSize, dib.Width);
+				PixelStorage.a(bitArray, 0, rowSize, dib.Width);
 
-				dib.pBitLines[i] = PixelConverter.CreateRow(rowSize);
+				dib.RowRuns[i] = PixelStorage.PackRow(rowSize);
 
 			}
 			return i;

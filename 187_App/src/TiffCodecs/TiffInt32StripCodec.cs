@@ -34,7 +34,7 @@ namespace TiffCodecs {
 				{
 					TiffCodec.CopyDecodedInts(header, dib, intArray, 0,
 						size, i,
-						stream.GetByteOrder());
+						stream.ByteOrder);
 				}
 			}
 			return i;

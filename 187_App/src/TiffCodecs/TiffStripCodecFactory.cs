@@ -11,7 +11,7 @@ namespace TiffCodecs {
 			TiffCodec.TiffHeader header, EndianStream stream, RowDecoder decoder)
 		{
 			TiffCodec.StripCodec res = null;
-			if (dib is DibBuffer)
+			if (dib is ArrayDIB)
 			{
 				if (dib.ChannelDepths[0] == 12)
 				{

@@ -29,7 +29,7 @@ namespace TiffCodecs {
 			{
 				decoder.ReadAndDecodeRow(stream, bitArray, 0, size);
 				TiffCodec.CopyDecodedBytes(header, dib, bitArray, 0, size, i,
-					stream.GetByteOrder());
+					stream.ByteOrder);
 			}
 			return i;
 		}

@@ -12,14 +12,14 @@ namespace TiffCodecs
         #region Constructor methods
         public LzwStripReader(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream Stream)
         {
-            this.a = (DibRowWriter)dib;
+            this.a = (RunLengthDib)dib;
             kv = header;
             int nextCodeLength = 8;
             bool createStringTable = false;
             // Peeks at the first two bytes of the first strip. If the low 9 bits of the
             // little-endian value are 0x100 (the clear code), the decoder starts with a fresh
             // string table.
-            Stream.Seek(header.StripOffsets[0], IGSeekOrigin.Begin);
+            Stream.Seek(header.StripOffsets[0], IGSeekOrigin.BEGIN);
             byte tempByte = Stream.ReadByte();
             byte tempByte2 = Stream.ReadByte();
 
@@ -29,10 +29,10 @@ namespace TiffCodecs
             }
 
             // Moves back 2 bytes so that the decoder reads the strip from its first byte.
-            Stream.Seek(-2, IGSeekOrigin.Current);
+            Stream.Seek(-2, IGSeekOrigin.CURRENT);
             kw = new LzwDecoder(nextCodeLength, createStringTable);
             kx = header.RowsPerStrip;
-            ky = PixelConverter.b(dib.Width);
+            ky = PixelStorage.b(dib.Width);
             this.b = TiffCodec.ComputeUncompressedRowBytes(((ImGearDIB)this.a).BitsPerChannel, ((ImGearDIB)this.a).Width, kv.BitsPerSample[0], kv.SamplesPerPixel, false);
         }
         #endregion
@@ -53,8 +53,8 @@ namespace TiffCodecs
             for (int x = 0; x < numRows && index + this.b <= srTempLen; x++)
             {
                 TiffCodec.InvertAndReverseFillOrder(kv, srTemp, index, this.b);
-                PixelConverter.a(srTemp, index, ky, ((ImGearDIB)this.a).Width);
-                this.a.a[numRow] = PixelConverter.b(ky);
+                PixelStorage.a(srTemp, index, ky, ((ImGearDIB)this.a).Width);
+                this.a.RowRuns[numRow] = PixelStorage.PackRow(ky);
                 index += this.b;
                 numRow++;
             }
@@ -93,7 +93,7 @@ namespace TiffCodecs
                 createStringTable = true;
             }
 
-            input.Seek(-2, IGSeekOrigin.Current);
+            input.Seek(-2, IGSeekOrigin.CURRENT);
 
             la = new LzwDecoder(nextCodeLength, createStringTable);
         }
@@ -114,11 +114,11 @@ namespace TiffCodecs
                 for (int x = 0; x < numRows && index + this.b * 2 <= srTempLen; x++)
                 {
                     // Samples are converted using the stream's byte order.
-                    short[] _16bit = ArrayHelper.a(this.b, srTemp, index, stream.a());
+                    short[] _16bit = ArrayResizer.a(this.b, srTemp, index, stream.ByteOrder);
                     if (lc)
-                        TiffCodec.CopyDecodedShortsWithOffset(kz, this.a, _16bit, 0, this.b, numRow, stream.a(), plane);
+                        TiffCodec.CopyDecodedShortsWithOffset(kz, this.a, _16bit, 0, this.b, numRow, stream.ByteOrder, plane);
                     else
-                        TiffCodec.CopyDecodedShorts(kz, this.a, _16bit, 0, this.b, numRow, stream.a());
+                        TiffCodec.CopyDecodedShorts(kz, this.a, _16bit, 0, this.b, numRow, stream.ByteOrder);
                     index += this.b * 2;
                     numRow++;
                 }
@@ -128,9 +128,9 @@ namespace TiffCodecs
                 for (int x = 0; x < numRows && index + this.b <= srTempLen; x++)
                 {
                     if (lc)
-                        TiffCodec.CopyDecodedBytesWithOffset(kz, this.a, srTemp, index, this.b, numRow, stream.a(), plane);
+                        TiffCodec.CopyDecodedBytesWithOffset(kz, this.a, srTemp, index, this.b, numRow, stream.ByteOrder, plane);
                     else
-                        TiffCodec.CopyDecodedBytes(kz, this.a, srTemp, index, this.b, numRow, stream.a());
+                        TiffCodec.CopyDecodedBytes(kz, this.a, srTemp, index, this.b, numRow, stream.ByteOrder);
                     index += this.b;
                     numRow++;
                 }

@@ -10,7 +10,7 @@ namespace TiffCodecs
     internal class Group34StripDecoderFactory : TiffCodec.StripCodecFactory
     {
         #region Creator methods
-        public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, IStripDecoderHost decoder)
+        public override TiffCodec.StripCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, RowDecoder decoder)
         {
 
             // The stream and the host are not used; the decoder is built from the image and the
@@ -33,7 +33,7 @@ namespace TiffCodecs
     internal class Group34StripEncoderFactory : TiffCodec.TileCodecFactory
     {
         #region Creator methods
-        public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, ConversionResult convInfo, ConversionEncoder encoder)
+        public override TiffCodec.TileCodec Create(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream, ConversionResult convInfo, RowEncoder encoder)
         {
             // Unlike the LZW writer, this encoder receives the output stream when it is created.
             return new Group34StripEncoder(dib, header, stream);

@@ -56,8 +56,7 @@ namespace FarPoint.Win.Spread.CellType
         public int DecimalPlaces { get; set; } = 2;
         public double MinimumValue { get; set; } = -99999999999999d;
         public double MaximumValue { get; set; } = 99999999999999d;
-        public bool ShowSeparator { get; set; }
-        protected virtual string Pattern => (ShowSeparator ? "N" : "F") + Math.Max(0, DecimalPlaces);
+        protected virtual string Pattern => "F" + Math.Max(0, DecimalPlaces);
 
         /// <summary>Text that reads as a number gives a double kept within the limits; empty text clears the cell.</summary>
         public override object Parse(string text)

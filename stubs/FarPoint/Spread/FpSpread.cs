@@ -20,7 +20,7 @@ namespace FarPoint.Win.Spread
     public enum SplitBoxPolicy { AsNeeded, Always, Never }
     public enum TabStripPolicy { AsNeeded, Always, Never }
     public enum SelectionBlockOptions { None = 0, Cells = 1, Rows = 2, Columns = 4, Sheet = 8 }
-    public enum CursorType { Normal, ColumnHeader, RowHeader, ColumnResize, RowResize, Locked }
+    public enum CursorType { Normal, ColumnHeader, RowHeader, Locked }
     public enum InputMapMode { WhenFocused, WhenAncestorOfFocused }
     public enum SpreadActions { None, MoveToNextColumnWrap, MoveToPreviousRow, MoveToNextRow, MoveToPreviousColumn, MoveToNextColumn }
     public enum VerticalPosition { Nearest, Top, Center, Bottom }
@@ -132,8 +132,7 @@ namespace FarPoint.Win.Spread
 
     public class TopChangeEventArgs : EventArgs
     {
-        public TopChangeEventArgs(int oldTop, int newTop) { OldTop = oldTop; NewTop = newTop; }
-        public int OldTop { get; }
+        public TopChangeEventArgs(int newTop) { NewTop = newTop; }
         public int NewTop { get; }
     }
 
@@ -165,7 +164,6 @@ namespace FarPoint.Win.Spread
         {
             { InputMapMode.WhenFocused, new InputMap() }, { InputMapMode.WhenAncestorOfFocused, new InputMap() }
         };
-        private readonly Dictionary<CursorType, Cursor> cursors = new Dictionary<CursorType, Cursor>();
         private readonly SpreadView view;
         private Control editor;
         private int topRow, leftColumn;
@@ -186,7 +184,6 @@ namespace FarPoint.Win.Spread
         public event EventHandler<EditorNotifyEventArgs> ComboSelChange;
         public event EventHandler<EditorNotifyEventArgs> ComboCloseUp;
         public event EventHandler EditModeOn;
-        public event EventHandler EditModeOff;
         public event EventHandler<ChangeEventArgs> Change;
         public event EventHandler<EnterCellEventArgs> EnterCell;
         public event EventHandler<LeaveCellEventArgs> LeaveCell;
@@ -235,8 +232,7 @@ namespace FarPoint.Win.Spread
         internal ICellEditor EditorHandle { get; }
 
         public InputMap GetInputMap(InputMapMode mode) => inputMaps[mode];
-        public void SetCursor(CursorType type, Cursor cursor) { cursors[type] = cursor; if (type == CursorType.Normal) Cursor = cursor; }
-        public Cursor GetCursor(CursorType type) => cursors.TryGetValue(type, out var c) ? c : Cursors.Default;
+        public void SetCursor(CursorType type, Cursor cursor) { if (type == CursorType.Normal) Cursor = cursor; }
         public SpreadView GetRootWorkbook() => view;
 
         // Viewport
@@ -246,8 +242,8 @@ namespace FarPoint.Win.Spread
         {
             row = Math.Max(0, row);
             if (row == topRow) return;
-            var old = topRow; topRow = row; Invalidate();
-            TopChange?.Invoke(this, new TopChangeEventArgs(old, row));
+            topRow = row; Invalidate();
+            TopChange?.Invoke(this, new TopChangeEventArgs(row));
         }
         public void SetViewportLeftColumn(int viewport, int column) { leftColumn = Math.Max(0, column); Invalidate(); }
         public int GetViewportBottomRow(int viewport)
@@ -465,7 +461,6 @@ namespace FarPoint.Win.Spread
                 cell.Text = text;
                 Change?.Invoke(this, new ChangeEventArgs(view, s.ActiveRowIndex, s.ActiveColumnIndex));
             }
-            EditModeOff?.Invoke(this, EventArgs.Empty);
             Invalidate();
         }
 
@@ -474,7 +469,6 @@ namespace FarPoint.Win.Spread
             if (editor == null) return;
             var ed = editor; editor = null;
             Controls.Remove(ed); ed.Dispose();
-            EditModeOff?.Invoke(this, EventArgs.Empty);
             Invalidate();
         }
 
@@ -702,7 +696,6 @@ namespace FarPoint.Excel
     public enum ExcelSaveFlags
     {
         NoFlagsSet = 0,
-        SaveCustomRowHeaders = 1,
         SaveCustomColumnHeaders = 2,
         SaveBothCustomRowAndColumnHeaders = 3,
         SaveAsFiltered = 8,

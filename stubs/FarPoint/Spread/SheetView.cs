@@ -15,13 +15,13 @@ namespace FarPoint.Win.Spread
 {
     public enum CellHorizontalAlignment { General, Left, Center, Right, Distributed, Justify }
     public enum CellVerticalAlignment { General, Top, Center, Bottom, Distributed, Justify }
-    public enum OperationMode { Normal, ReadOnly, RowMode, SingleSelect, MultiSelect, ExtendedSelect }
+    public enum OperationMode { Normal, ReadOnly, MultiSelect }
     public enum GridLineType { None, Flat, Raised, Lowered, Solid }
     public enum PrintType { All, CellRange, CurrentPage, PageRange }
     /// <summary>What a header shows where it has no text of its own.</summary>
     public enum HeaderAutoText { Blank, Numbers, Letters }
     /// <summary>How a selection is shown: in the selection colours, through the selection renderer, both or not at all.</summary>
-    public enum SelectionStyles { None = 0, SelectionColors = 1, SelectionRenderer = 2, Both = 3 }
+    public enum SelectionStyles { None = 0, SelectionRenderer = 2, Both = 3 }
 
     public class GridLine
     {
@@ -52,9 +52,7 @@ namespace FarPoint.Win.Spread
         public int RowEnd { get; set; }
         public int ColStart { get; set; }
         public int ColEnd { get; set; }
-        public bool ShowColor { get; set; } = true;
         public bool UseMax { get; set; } = true;
-        public bool ShowGrid { get; set; } = true;
         public bool ShowRowHeaders { get; set; } = true;
         public bool UseSmartPrint { get; set; }
         public float ZoomFactor { get; set; } = 1f;
@@ -63,10 +61,8 @@ namespace FarPoint.Win.Spread
     public class SortInfo
     {
         public SortInfo(int index, bool ascending) { Index = index; Ascending = ascending; }
-        public SortInfo(int index, bool ascending, System.Collections.IComparer comparer) : this(index, ascending) { Comparer = comparer; }
         public int Index { get; set; }
         public bool Ascending { get; set; }
-        public System.Collections.IComparer Comparer { get; set; }
     }
 
     /// <summary>Style shared by cells, rows and columns; a value left unset falls back to the next level.</summary>
@@ -276,7 +272,6 @@ namespace FarPoint.Win.Spread
         public string Note { get; set; }
         public string Formula { get; set; }
         public int RowSpan { get; set; } = 1;
-        public int ColumnSpan { get; set; } = 1;
         public IBorder Border { get; set; }
         public Font Font { get; set; }
         public bool CanFocus { get; set; } = true;
@@ -342,19 +337,6 @@ namespace FarPoint.Win.Spread
         public int Column { get; }
     }
 
-    public class SheetViewEventArgs : EventArgs
-    {
-        public SheetViewEventArgs(int row, int column) { Row = row; Column = column; }
-        public int Row { get; }
-        public int Column { get; }
-    }
-
-    public class SheetCellChangedEventArgs : EventArgs
-    {
-        public SheetCellChangedEventArgs(int row, int column) { Row = row; Column = column; }
-        public int Row { get; }
-        public int Column { get; }
-    }
 
     public class AxisModel
     {
@@ -429,9 +411,6 @@ namespace FarPoint.Win.Spread
 
         internal IEnumerable<SheetArea> Areas => new[] { DataArea, ColumnHeader, RowHeader, SheetCorner };
 
-        /// <summary>Raised when a cell value of the data area changes.</summary>
-        public event EventHandler<SheetCellChangedEventArgs> CellChanged;
-
         public string SheetName { get; set; }
         public RowCollection Rows { get; }
         public ColumnCollection Columns { get; }
@@ -464,7 +443,6 @@ namespace FarPoint.Win.Spread
         public int RowCount { get => Rows.Count; set => Rows.Count = value; }
         public int ColumnCount { get => Columns.Count; set => Columns.Count = value; }
         public int RowHeaderColumnCount { get => RowHeader.Columns.Count; set => RowHeader.Columns.Count = value; }
-        public int ColumnHeaderRowCount { get => ColumnHeader.Rows.Count; set => ColumnHeader.Rows.Count = value; }
         public bool ColumnHeaderVisible { get => ColumnHeader.Visible; set => ColumnHeader.Visible = value; }
         public bool RowHeaderVisible { get => RowHeader.Visible; set => RowHeader.Visible = value; }
 
@@ -490,12 +468,7 @@ namespace FarPoint.Win.Spread
             activeRow = activeColumn = 0;
         }
 
-        internal void OnCellChanged(Cell cell)
-        {
-            if (cell.Area != DataArea) { Owner?.Invalidate(); return; }
-            CellChanged?.Invoke(this, new SheetCellChangedEventArgs(cell.Row.Index, cell.Column.Index));
-            Owner?.Invalidate();
-        }
+        internal void OnCellChanged(Cell cell) { Owner?.Invalidate(); }
         internal void OnLayoutChanged() { Owner?.Invalidate(); }
         internal void Forget(AxisItem item)
         {
@@ -524,24 +497,20 @@ namespace FarPoint.Win.Spread
         {
             list.RemoveAll(s => s.Row == row && s.Column == column);
             list.Add(new CellRange(row, column, rowCount, columnCount));
-            var c = area.GetCell(row, column); c.RowSpan = rowCount; c.ColumnSpan = columnCount;
+            var c = area.GetCell(row, column); c.RowSpan = rowCount;
         }
         public void RemoveSpanCell(int row, int column)
         {
             spans.RemoveAll(s => s.Row == row && s.Column == column);
             var c = DataArea.FindCell(Rows.Items.ElementAtOrDefault(row), Columns.Items.ElementAtOrDefault(column));
-            if (c != null) { c.RowSpan = 1; c.ColumnSpan = 1; }
+            if (c != null) c.RowSpan = 1;
         }
         public CellRange GetSpanCell(int row, int column) => spans.FirstOrDefault(s => s.Contains(row, column));
 
         // Sizes and visibility
         public float GetRowHeight(int row) => Rows[row].Height;
         public void SetRowHeight(int row, float height) { Rows[row].Height = height; OnLayoutChanged(); }
-        public float GetColumnWidth(int column) => Columns[column].Width;
-        public void SetColumnWidth(int column, float width) { Columns[column].Width = width; OnLayoutChanged(); }
         public bool GetColumnVisible(int column) => Columns[column].Visible;
-        public void SetColumnVisible(int column, bool visible) { Columns[column].Visible = visible; OnLayoutChanged(); }
-        public bool GetRowVisible(int row) => Rows[row].Visible;
         public float GetPreferredRowHeight(int row) => Rows[row].GetPreferredHeight();
         public void SetMultipleColumnWidths(int column, int count, float width)
         {
@@ -591,7 +560,7 @@ namespace FarPoint.Win.Spread
             {
                 var col = Columns[s.Index];
                 Func<Row, object> key = r => DataArea.FindCell(r, col)?.Value;
-                var comparer = new ValueComparer(s.Comparer);
+                var comparer = new ValueComparer();
                 sorted = sorted == null
                     ? (s.Ascending ? slice.OrderBy(key, comparer) : slice.OrderByDescending(key, comparer))
                     : (s.Ascending ? sorted.ThenBy(key, comparer) : sorted.ThenByDescending(key, comparer));
@@ -606,7 +575,7 @@ namespace FarPoint.Win.Spread
         public bool SortColumns(int row, bool ascending)
         {
             var r = Rows[row];
-            var comparer = new ValueComparer(null);
+            var comparer = new ValueComparer();
             Func<Column, object> key = c => DataArea.FindCell(r, c)?.Value;
             var sorted = (ascending ? Columns.Items.OrderBy(key, comparer) : Columns.Items.OrderByDescending(key, comparer)).ToList();
             Columns.Items.Clear(); Columns.Items.AddRange(sorted);
@@ -616,11 +585,8 @@ namespace FarPoint.Win.Spread
 
         private sealed class ValueComparer : IComparer<object>
         {
-            private readonly System.Collections.IComparer custom;
-            public ValueComparer(System.Collections.IComparer custom) { this.custom = custom; }
             public int Compare(object x, object y)
             {
-                if (custom != null) return custom.Compare(x, y);
                 if (x == null || x is string sx && sx.Length == 0) return (y == null || y is string sy && sy.Length == 0) ? 0 : 1;
                 if (y == null || y is string sy2 && sy2.Length == 0) return -1;
                 if (double.TryParse(Convert.ToString(x), out var dx) && double.TryParse(Convert.ToString(y), out var dy)) return dx.CompareTo(dy);
@@ -676,7 +642,7 @@ namespace FarPoint.Win.Spread.Model
     public enum ReferenceStyle { A1, R1C1 }
     public enum SelectionPolicy { Single, Range, MultiRange }
     public enum SortIndicator { None, Ascending, Descending }
-    public enum IncludeHeaders { None, RowHeadersCustomOnly, ColumnHeadersCustomOnly, BothCustomOnly }
+    public enum IncludeHeaders { None }
 
     public class CellRange
     {

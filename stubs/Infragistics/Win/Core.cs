@@ -15,13 +15,12 @@ namespace Infragistics.Win
     public enum GradientAlignment { Default, Element, Client, Form }
     public enum HAlign { Default, Left, Center, Right }
     public enum VAlign { Default, Top, Middle, Bottom }
-    public enum TextTrimming { Default, None, Character, Word, EllipsisCharacter, EllipsisWord, EllipsisPath }
-    public enum ScaleImage { Never, OnlyWhenNeeded, Always }
+    public enum TextTrimming { Default, None, Character, Word, EllipsisCharacter, EllipsisWord }
+    public enum ScaleImage { Never, Always }
     public enum HeaderStyle { Default, Standard, WindowsXPCommand, XPThemed }
     public enum EmbeddableElementDisplayStyle { Default, Standard, Office2007, VisualStudio2005, WindowsVista }
-    public enum UIElementButtonStyle { Default, Button, Button3D, Flat, Borderless, Office2007ScrollbarButton, Office2003BorderlessButton, Office2007RibbonButton, VisualStudio, VisualStudio2005Button, WindowsVista, WindowsVistaButton, WindowsXPCommandButton }
-    public enum UIElementBorderStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised, InsetSoft, RaisedSoft, Rounded1, Rounded4, Etched }
-    public enum ButtonDisplayStyle { Always, OnMouseEnter, OnMouseEnterAndFocus, Never }
+    public enum UIElementButtonStyle { Default, Button, Flat, Borderless, Office2003BorderlessButton, Office2007RibbonButton, VisualStudio, VisualStudio2005Button, WindowsVista, WindowsVistaButton, WindowsXPCommandButton }
+    public enum UIElementBorderStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised, InsetSoft, RaisedSoft, Etched }
 
     /// <summary>
     /// The steps of drawing one element, each offered to the draw filter (a filter that returns True
@@ -118,9 +117,6 @@ namespace Infragistics.Win
         public FontData FontData { get; private set; } = new FontData();
         public bool HasFontData => FontData.ShouldSerialize();
         public object Clone() { var a = (Appearance)MemberwiseClone(); a.FontData = (FontData)FontData.MemberwiseCloneData(); return a; }
-
-        internal Color Back(Color fallback) => BackColor.IsEmpty ? fallback : BackColor;
-        internal Color Fore(Color fallback) => ForeColor.IsEmpty ? fallback : ForeColor;
     }
 
     public class AppearancesCollection : List<Appearance>
@@ -343,7 +339,7 @@ namespace Infragistics.Win
     }
 
     [Flags]
-    public enum UIElementButtonState { Normal = 0, MouseDown = 1, MouseOver = 2, StateButtonDown = 4 }
+    public enum UIElementButtonState { Normal = 0, MouseDown = 1 }
 
     public class ButtonUIElement : UIElement
     {
@@ -365,7 +361,6 @@ namespace Infragistics.Win
         public UIElement Element { get; }
         public Graphics Graphics { get; }
         public Font Font { get; }
-        public Appearance AppearanceData => Element.Appearance ?? new Appearance();
 
         /// <summary>Draws the given sides of a border in a style, in the element's border colour (grey where none is set).</summary>
         public void DrawBorders(UIElementBorderStyle borderStyle, Border3DSide sides, Rectangle rect)

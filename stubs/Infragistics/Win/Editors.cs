@@ -5,7 +5,7 @@ using System.Collections.Generic;
 
 namespace Infragistics.Win
 {
-    public enum SpinButtonDisplayStyle { None, OnLeft, OnRight }
+    public enum SpinButtonDisplayStyle { None, OnRight }
 
     public class ValueListItem
     {

@@ -29,7 +29,7 @@ namespace Infragistics.Win.Misc
         public Appearance Appearance { get; set; } = new Appearance();
     }
 
-    public enum GroupBoxBorderStyle { Default, None, Rectangular3D, RectangularSolid, Rounded }
+    public enum GroupBoxBorderStyle { Default, None, Rounded }
 
     public class UltraGroupBox : GroupBox, ISupportInitialize
     {
@@ -50,7 +50,7 @@ namespace Infragistics.Win.Misc
         public System.Drawing.Size ImageSize { get; set; } = new System.Drawing.Size(16, 16);
     }
 
-    public enum SplitButtonDisplayStyle { Default, DropDown, DropDownButtonOnly }
+    public enum SplitButtonDisplayStyle { Default, DropDown }
 
     /// <summary>Holds a control that a drop-down button shows under itself.</summary>
     public class UltraPopupControlContainer : Component

@@ -25,25 +25,23 @@ namespace Infragistics.UltraChart.Shared.Styles
 {
     public enum ChartType
     {
-        AreaChart, BarChart, ColumnChart, LineChart, PieChart, BubbleChart, ScatterChart, HeatMapChart,
-        AreaChart3D, BarChart3D, ColumnChart3D, LineChart3D, PieChart3D, HeatMapChart3D, StackBarChart,
-        StackColumnChart, StackBarChart3D, StackColumnChart3D, DoughnutChart, DoughnutChart3D, CandleChart,
-        PolarChart, Composite, StackAreaChart, StackLineChart, FunnelChart, FunnelChart3D, PyramidChart,
-        PyramidChart3D, ConeChart3D, GanttChart, ParetoChart, HistogramChart, BoxChart, ProbabilityChart,
-        ColumnLineChart, SplineChart, SplineAreaChart, TreeMapChart, StackSplineChart, StackSplineAreaChart,
+        AreaChart, BarChart, ColumnChart, LineChart, PieChart,
+        ColumnChart3D, PieChart3D, StackBarChart,
+        StackColumnChart, DoughnutChart, DoughnutChart3D,
+        Composite, StackAreaChart, StackLineChart, FunnelChart, FunnelChart3D, PyramidChart,
+        PyramidChart3D, ConeChart3D, GanttChart,
     }
-    public enum PaintElementType { None, SolidFill, Gradient, Hatch, Texture, Image, CustomBrush }
-    public enum PaintElementFill { Default }
+    public enum PaintElementType { None, SolidFill, Gradient, Hatch, Texture, Image }
     public enum AxisLabelLayoutBehaviors { None, Auto, UseCollection }
-    public enum TextOrientation { Horizontal, VerticalLeftFacing, VerticalRightFacing, Custom }
+    public enum TextOrientation { Horizontal, VerticalLeftFacing, Custom }
     public enum LineDrawStyle { Solid, Dash, Dot, DashDot, DashDotDot }
-    public enum AxisTickStyle { Percentage, DataInterval, Smart }
-    public enum ColorModels { LinearRange, CustomLinear, CustomRandom, CustomSkin, PureRandom, Grayscale }
+    public enum AxisTickStyle { Percentage, Smart }
+    public enum ColorModels { LinearRange, CustomLinear, Grayscale }
     public enum AxisDataType { String, Numeric, Time }
-    public enum AxisNumber { X_Axis, Y_Axis, Z_Axis, Y2_Axis, X2_Axis, Z2_Axis }
+    public enum AxisNumber { X_Axis, Y_Axis }
     public enum LegendLocation { Left, Right, Top, Bottom, Free }
-    public enum PieLabelFormat { None, ItemLabel, DataValue, PercentValue, Custom, ItemLabelDataValue }
-    public enum AxisItemLabelFormat { None, ItemLabel, DataValue, Custom, ItemLabelDataValue }
+    public enum PieLabelFormat { None, DataValue, PercentValue, Custom }
+    public enum AxisItemLabelFormat { None, DataValue, Custom }
     public enum TooltipDisplay { Never, MouseMove, MouseClick }
     public enum AxisRangeType { Automatic, Custom }
     public enum GradientStyle { None }
@@ -51,7 +49,7 @@ namespace Infragistics.UltraChart.Shared.Styles
 
 namespace Infragistics.UltraChart.Core.Layers
 {
-    public enum SetLabelAxisType { ContinuousData, GroupBySeries, DateData }
+    public enum SetLabelAxisType { ContinuousData, DateData }
 }
 
 namespace Infragistics.UltraChart.Data.Series

@@ -12,7 +12,7 @@ using System.Xml.Linq;
 
 namespace Infragistics.Win
 {
-    public enum BackHatchStyle { Default, None, BackwardDiagonal, ForwardDiagonal, Percent50, Percent90 }
+    public enum BackHatchStyle { Default, None, BackwardDiagonal, ForwardDiagonal, Percent90 }
 
     public delegate void PropertyChangedEventHandler(object sender, PropertyChangedEventArgs e);
 }
@@ -21,11 +21,11 @@ namespace Infragistics.Win.UltraWinDock
 {
     public enum DockedLocation { Floating, DockedLeft, DockedRight, DockedTop, DockedBottom }
     public enum DockedState { Docked, Floating }
-    public enum DragWindowStyle { Standard, Layered, LayeredIfSupported, Outline, OutlineWithCursor, TexturedSemiTransparent }
-    public enum AnimationSpeed { StandardSpeed, StandardSpeedPlus1, StandardSpeedPlus2, StandardSpeedPlus3, StandardSpeedPlus4, StandardSpeedMinus1, StandardSpeedMinus2 }
-    public enum WindowStyle { Standard, Office2000, OfficeXP, Office2003, VisualStudio2005, WindowsXP, WindowsVista }
+    public enum DragWindowStyle { Standard, Layered, Outline, TexturedSemiTransparent }
+    public enum AnimationSpeed { StandardSpeed, StandardSpeedPlus3, StandardSpeedPlus4 }
+    public enum WindowStyle { Standard, Office2003, VisualStudio2005, WindowsVista }
     public enum CaptionStyle { Standard, VisualStudio2005, WindowsVista }
-    public enum ChildPaneStyle { HorizontalSplit, VerticalSplit, TabGroup, SlidingGroup }
+    public enum ChildPaneStyle { HorizontalSplit }
     public enum CaptionButtonAlignment { Default, Left, Right }
 
     /// <summary>Appearances of a pane's caption, tab and body.</summary>
@@ -173,7 +173,6 @@ namespace Infragistics.Win.UltraWinDock
         public string SettingsKey { get; set; }
         public CaptionButtonAlignment CaptionButtonAlignment { get; set; }
         public bool SaveSettings { get; set; }
-        public PaneSettings DefaultPaneSettings { get; } = new PaneSettings();
 
         /// <summary>Whether the panes show: hiding the manager hides every pane's control.</summary>
         public bool Visible

@@ -43,14 +43,6 @@ namespace Infragistics.Win.UltraWinGrid
             DataSource = dataSource;
         }
 
-        /// <summary>The row whose ValueMember value equals the given value (compared as text).</summary>
-        public UltraGridRow RowOfValue(object value)
-        {
-            if (value == null || string.IsNullOrEmpty(ValueMember)) return null;
-            return Rows.Cast<UltraGridRow>().FirstOrDefault(r => r.Cells.Exists(ValueMember) && r.Cells[ValueMember].Value != null
-                                                                && r.Cells[ValueMember].Value.ToString() == value.ToString());
-        }
-
         internal override bool IsRowSelected(UltraGridRow row, bool flag) => row == selectedRow;
 
         internal override bool SetRowSelected(UltraGridRow row, bool value)
@@ -77,9 +69,9 @@ namespace Infragistics.Win.UltraWinGrid
 namespace Infragistics.Win.UltraWinGrid
 {
     /// <summary>When the grid writes an edited cell to its data.</summary>
-    public enum UpdateMode { OnCellChange, OnCellChangeOrLostFocus, OnRowChange, OnRowChangeOrLostFocus, OnUpdate }
+    public enum UpdateMode { OnCellChange, OnCellChangeOrLostFocus, OnUpdate }
 
-    public enum RowSelectorHeaderStyle { Default, None, ExtendFirstColumn, SeparateElement, ColumnChooserButton }
+    public enum RowSelectorHeaderStyle { Default, None }
 
     public enum RowSelectorNumberStyle { Default, None, RowIndex, ListIndex, VisibleIndex }
 

@@ -72,7 +72,7 @@ namespace Infragistics.Win.UltraWinGrid
         public PosChanged PosChanged { get; }
         public ColumnHeader[] ColumnHeaders { get; }
     }
-    public enum PosChanged { Moved, Sized, Swapped, HiddenStateChanged }
+    public enum PosChanged { Moved, Sized, Swapped }
     public class DoubleClickCellEventArgs : EventArgs
     {
         public DoubleClickCellEventArgs(UltraGridCell cell) { Cell = cell; }
@@ -107,9 +107,6 @@ namespace Infragistics.Win.UltraWinGrid
     }
     public class BeforeExitEditModeEventArgs : CancelEventArgs
     {
-        public BeforeExitEditModeEventArgs(bool forceExit, bool cancellingEditOperation) { ForceExit = forceExit; CancellingEditOperation = cancellingEditOperation; }
-        public bool ForceExit { get; }
-        public bool CancellingEditOperation { get; }
     }
     public class BeforeCellUpdateEventArgs : CancelEventArgs
     {
@@ -121,7 +118,6 @@ namespace Infragistics.Win.UltraWinGrid
     {
         public FilterRowEventArgs(UltraGridRow row) { Row = row; }
         public UltraGridRow Row { get; }
-        public bool RowPassesFilters { get; set; } = true;
     }
 
     public enum PropertyIds { ColumnHeadersVisible }
@@ -147,7 +143,6 @@ namespace Infragistics.Win.UltraWinGrid
         public event DoubleClickRowEventHandler DoubleClickRow;
         public event EventHandler<DoubleClickHeaderEventArgs> DoubleClickHeader;
         public event EventHandler<BeforeColRegionScrollEventArgs> BeforeColRegionScroll;
-        public event EventHandler<ColScrollRegionEventArgs> AfterColRegionScroll;
         public event EventHandler<RowEventArgs> BeforeRowActivate;
         public event EventHandler<CancelableCellEventArgs> BeforeCellActivate;
         public event EventHandler<RowEventArgs> AfterRowCollapsed;
@@ -168,7 +163,6 @@ namespace Infragistics.Win.UltraWinGrid
         internal void RaiseDoubleClickRow(DoubleClickRowEventArgs e) => DoubleClickRow?.Invoke(this, e);
         internal void RaiseDoubleClickHeader(DoubleClickHeaderEventArgs e) => DoubleClickHeader?.Invoke(this, e);
         internal void RaiseBeforeColRegionScroll(BeforeColRegionScrollEventArgs e) => BeforeColRegionScroll?.Invoke(this, e);
-        internal void RaiseAfterColRegionScroll(ColScrollRegionEventArgs e) => AfterColRegionScroll?.Invoke(this, e);
         internal void RaiseBeforeRowRegionScroll(BeforeRowRegionScrollEventArgs e) => BeforeRowRegionScroll?.Invoke(this, e);
         internal void RaiseBeforeRowActivate(RowEventArgs e) => BeforeRowActivate?.Invoke(this, e);
         internal void RaiseBeforeCellActivate(CancelableCellEventArgs e) => BeforeCellActivate?.Invoke(this, e);

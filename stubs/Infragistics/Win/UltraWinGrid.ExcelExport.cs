@@ -12,7 +12,7 @@ using Infragistics.Excel;
 
 namespace Infragistics.Excel
 {
-    public enum WorkbookFormat { Excel97To2003, Excel97To2003Template, Excel2007, Excel2007MacroEnabled, Excel2007MacroEnabledTemplate, Excel2007Template }
+    public enum WorkbookFormat { Excel97To2003, Excel2007, Excel2007MacroEnabled }
 }
 
 namespace Infragistics.Documents.Excel

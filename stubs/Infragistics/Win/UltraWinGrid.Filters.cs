@@ -8,7 +8,7 @@ using System.Linq;
 namespace Infragistics.Win.UltraWinGrid
 {
     public enum FilterComparisionOperator { Equals, NotEquals, LessThan, LessThanOrEqualTo, GreaterThan, GreaterThanOrEqualTo, Like, Contains }
-    public enum AllowRowSummaries { Default, False, True, SingleSummary, BasedOnDataType }
+    public enum AllowRowSummaries { Default, False, True }
 
     /// <summary>One condition on a column's values.</summary>
     public class FilterCondition

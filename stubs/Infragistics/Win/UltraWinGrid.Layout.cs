@@ -13,15 +13,15 @@ using System.Windows.Forms;
 namespace Infragistics.Win.UltraWinGrid
 {
     [Flags] public enum AllowMultiCellOperation { Default = 0, None = 1, Copy = 2, CopyWithHeaders = 4, Cut = 8, Delete = 16, Paste = 32, Undo = 64, Redo = 128, All = 0xfe }
-    public enum ColumnAutoSizeMode { Default, None, VisibleRows, SiblingRowsOnly, AllRowsInBand }
-    public enum ColumnSizingArea { Default, HeadersOnly, CellsOnly, EntireColumn }
-    public enum HeaderPlacement { Default, RepeatOnBreak, FixedOnTop, OncePerRowIsland, OncePerGroupedRowIsland }
-    public enum RowArea { Other, Cell, RowSelector, Preview }
-    public enum Scrollbar { Default, Show, ShowIfNeeded, Hide }
+    public enum ColumnAutoSizeMode { Default, None, VisibleRows, AllRowsInBand }
+    public enum ColumnSizingArea { Default, HeadersOnly, EntireColumn }
+    public enum HeaderPlacement { Default, FixedOnTop }
+    public enum RowArea { Other, Cell, Preview }
+    public enum Scrollbar { Default, Show, Hide }
     public enum TipStyle { Default, Show, Hide }
     public enum UseScrollWindow { None, VerticalOnly, Both }
     public enum VisibleRelation { First, Last, Next, Previous }
-    public enum BandOrigin { PreRowArea, RowSelector, RowCellArea }
+    public enum BandOrigin { PreRowArea }
     public enum RefreshRow { RefreshDisplay, ReloadData, FireInitializeRow }
 
     public delegate void ColScrollRegionEventHandler(object sender, ColScrollRegionEventArgs e);
@@ -144,7 +144,6 @@ namespace Infragistics.Win.UltraWinGrid
                 }
                 position = v;
                 layout.Grid.Invalidate();
-                if (g != null && g.EventManager.AllEventsEnabled) g.RaiseAfterColRegionScroll(new ColScrollRegionEventArgs(this));
             }
         }
 
@@ -907,7 +906,7 @@ namespace Infragistics.Win.UltraWinGrid
             if (!IsInEditMode) return true;
             if (EventManager.AllEventsEnabled)
             {
-                var before = new BeforeExitEditModeEventArgs(force, cancel);
+                var before = new BeforeExitEditModeEventArgs();
                 RaiseBeforeExitEditMode(before);
                 if (before.Cancel && !force) return false;
             }

@@ -14,14 +14,14 @@ using System.Windows.Forms;
 namespace Infragistics.Win.UltraWinGrid
 {
     public enum CellClickAction { Default, Edit, RowSelect, CellSelect, EditAndSelectText }
-    public enum HeaderClickAction { Default, Select, SortSingle, SortMulti, ExternalSortSingle, ExternalSortMulti }
+    public enum HeaderClickAction { Default, Select, SortSingle, SortMulti }
     public enum ScrollBounds { ScrollToLastItem, ScrollToFill }
     public enum ScrollStyle { Default, Immediate, Deferred }
     public enum ViewStyleBand { Vertical, Horizontal, OutlookGroupBy }
     public enum ViewStyle { SingleBand, MultiBand }
-    public enum EditAreaDisplayStyle { Default, DisplayText, DisplayTextAndPicture }
+    public enum EditAreaDisplayStyle { Default, DisplayText }
     public enum AutoFitStyle { None, ResizeAllColumns, ExtendLastColumn }
-    public enum SelectType { Default, None, Single, Extended, SingleAutoDrag, ExtendedAutoDrag }
+    public enum SelectType { Default, None, Single, Extended, SingleAutoDrag }
     public enum TabNavigation { NextCell, NextControl, NextControlOnLastCell }
     public enum Activation { AllowEdit, ActivateOnly, NoEdit, Disabled }
     public enum GridRowType { DataRow, GroupByRow }
@@ -29,25 +29,25 @@ namespace Infragistics.Win.UltraWinGrid
     public enum PerformAutoSizeType { None, VisibleRows, AllRowsInBand }
     public enum AllowColSizing { Default, None, Free, Synchronized }
     public enum RowConnectorStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised }
-    public enum ShowExpansionIndicator { Default, Always, Never, CheckOnExpand, CheckOnDisplay }
+    public enum ShowExpansionIndicator { Default, Always, Never, CheckOnExpand }
     public enum SiblingRow { First, Last, Next, Previous }
     public enum ChildRow { First, Last }
     public enum UltraComboStyle { DropDown, DropDownList }
     public enum SortIndicator { Default, None, Ascending, Descending, Disabled }
-    public enum AllowAddNew { Default, No, Yes, KeepRowsOnly, TemplateOnBottom, TemplateOnTop, FixedAddRowOnTop, FixedAddRowOnBottom }
+    public enum AllowAddNew { Default, No, Yes, TemplateOnBottom }
     public enum AllowColMoving { Default, NotAllowed, WithinBand, WithinGroup }
     public enum AllowColSwapping { Default, NotAllowed, WithinBand, WithinGroup }
-    public enum RowSizing { Default, Fixed, Free, Sychronized, AutoFixed, AutoFree }
-    public enum RowSizingArea { Default, RowSelectorsOnly, RowBordersOnly, EntireRow }
-    public enum SupportDataErrorInfo { None, RowsOnly, CellsOnly, RowsAndCells }
-    public enum ColumnStyle { Default, Edit, EditButton, DropDown, DropDownList, DropDownValidate, DropDownCalendar, CheckBox, Image }
+    public enum RowSizing { Default, Fixed, Free, AutoFixed, AutoFree }
+    public enum RowSizingArea { Default, EntireRow }
+    public enum SupportDataErrorInfo { None }
+    public enum ColumnStyle { Default, Edit, EditButton, DropDown, DropDownList, DropDownCalendar, CheckBox, Image }
     public enum UltraGridAction { EnterEditMode, ExitEditMode, ToggleDropdown, CloseDropdown, NextCell, PrevCell, NextRow, PrevRow, CopySelectedCells }
-    public enum SortComparisonType { Default, CaseInsensitive, CaseSensitive }
-    public enum FilterComparisonType { Default, CaseInsensitive, CaseSensitive }
-    public enum FilterOperandStyle { Default, None, Disabled, Edit, DropDownList, Combo, FilterUIProvider }
-    public enum FilterOperatorDefaultValue { Equals, NotEquals, LessThan, LessThanOrEqualTo, GreaterThan, GreaterThanOrEqualTo, Like, Match, NotLike, DoesNotMatch, StartsWith, DoesNotStartWith, EndsWith, DoesNotEndWith, Contains, DoesNotContain }
-    [Flags] public enum FilterOperatorDropDownItems { Default = 0, None = 1, Equals = 2, NotEquals = 4, LessThan = 8, LessThanOrEqualTo = 16, GreaterThan = 32, GreaterThanOrEqualTo = 64, Like = 128, Contains = 256, All = 0x7fffffff }
-    public enum FilterClearButtonLocation { Default, Row, FilterCell, RowAndFilterCell, Hidden }
+    public enum SortComparisonType { Default, CaseSensitive }
+    public enum FilterComparisonType { Default, CaseSensitive }
+    public enum FilterOperandStyle { Default, None, Disabled, Edit, DropDownList, Combo }
+    public enum FilterOperatorDefaultValue { Equals, NotEquals, LessThan, GreaterThan, GreaterThanOrEqualTo, Like, Match, NotLike, StartsWith, EndsWith, Contains }
+    [Flags] public enum FilterOperatorDropDownItems { Default = 0, None = 1, Equals = 2, NotEquals = 4, LessThan = 8, GreaterThan = 32, GreaterThanOrEqualTo = 64, Like = 128, Contains = 256, All = 0x7fffffff }
+    public enum FilterClearButtonLocation { Default, Row, Hidden }
 
     public class BeforeRowsDeletedEventArgs : System.ComponentModel.CancelEventArgs
     {
@@ -1404,8 +1404,6 @@ namespace Infragistics.Win.UltraWinGrid
         public int OriginY { get; set; }
         public int SpanX { get; set; } = 2;
         public int SpanY { get; set; } = 2;
-        public System.Drawing.Size PreferredCellSize { get; set; }
-        public System.Drawing.Size PreferredLabelSize { get; set; }
     }
 
     /// <summary>A row that heads the rows of one value of a grouped-by column.</summary>

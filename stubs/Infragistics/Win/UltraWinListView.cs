@@ -10,7 +10,7 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinScrollBar
 {
-    public enum ScrollBarViewStyle { Default, Standard, Office2007, Office2010, Office2013 }
+    public enum ScrollBarViewStyle { Default, Standard, Office2007, Office2010 }
 
     public class ScrollBarLook
     {
@@ -27,7 +27,7 @@ namespace Infragistics.Win.UltraWinScrollBar
 namespace Infragistics.Win.UltraWinListView
 {
     public enum UltraListViewStyle { Details, List, Icons, Tiles, Thumbnails }
-    public enum CheckBoxStyle { None, CheckBox, TriStateCheckBox, RadioButton }
+    public enum CheckBoxStyle { None, CheckBox, RadioButton }
     public enum Sorting { None, Ascending, Descending }
 
     public class UltraListViewItem

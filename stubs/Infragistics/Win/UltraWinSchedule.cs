@@ -11,10 +11,10 @@ using Infragistics.Win.UltraWinSchedule.MonthViewMulti;
 
 namespace Infragistics.Win.UltraWinSchedule
 {
-    public enum SelectType { None, Single, Extended, SingleSameMonth }
+    public enum SelectType { None, Single, Extended }
     public enum ResizeMode { Default, Full, MonthDimensions, None }
     public enum ViewStyle { Default, Standard, Office2003, Office2007 }
-    public enum DayOfWeekCaptionStyle { Default, FirstLetter, ShortDescription, LongDescription, Hidden }
+    public enum DayOfWeekCaptionStyle { Default, ShortDescription, Hidden }
 
     public class Day
     {
@@ -48,7 +48,6 @@ namespace Infragistics.Win.UltraWinSchedule
         internal DayOfWeek(System.DayOfWeek day) { Day = day; }
         public System.DayOfWeek Day { get; }
         public string ShortDescriptionResolved => CultureInfo.CurrentCulture.DateTimeFormat.GetAbbreviatedDayName(Day);
-        public string LongDescriptionResolved => CultureInfo.CurrentCulture.DateTimeFormat.GetDayName(Day);
     }
 
     public class AfterActiveDayChangedEventArgs : EventArgs

@@ -11,11 +11,11 @@ using Infragistics.Win.UltraWinTabs;
 
 namespace Infragistics.Win.UltraWinTabs
 {
-    public enum TabLayoutStyle { SingleRowAutoSize, SingleRowFixed, SingleRowSizeToFit, SingleRowCompressed, SingleRowTabsPerRow, MultiRowAutoSize, MultiRowFixed, MultiRowSizeToFit, MultiRowTabsPerRow, SingleRowJustified }
+    public enum TabLayoutStyle { SingleRowAutoSize, MultiRowAutoSize, MultiRowTabsPerRow }
     public enum TabOrientation { Default, TopLeft, TopRight, BottomLeft, BottomRight, LeftTop, LeftBottom, RightTop, RightBottom }
-    [Flags] public enum TabScrollButtons { Default = 0, None = 1, NextPrevious = 2, FirstLast = 4, NextPagePreviousPage = 8 }
-    public enum MultiRowSelectionStyle { Default, MoveSelectedRowToBottom, HighlightTab }
-    public enum TabButtonStyle { Default, Flat, Borderless, Button3D, PopupBorderless }
+    [Flags] public enum TabScrollButtons { Default = 0, None = 1 }
+    public enum MultiRowSelectionStyle { Default }
+    public enum TabButtonStyle { Default, Flat, Borderless }
 
     /// <summary>Answers for the laid-out rows of a tab control.</summary>
     public class TabManager
@@ -50,9 +50,9 @@ namespace Infragistics.Win.UltraWinTabs
 
 namespace Infragistics.Win.UltraWinTabControl
 {
-    public enum NavigationStyle { Default, NextPreviousControl, NextPreviousControlOrTab, AutoSelect }
+    public enum NavigationStyle { Default, AutoSelect }
     public enum ViewStyle { Default, Standard, Office2003, VisualStudio2005, Office2007 }
-    public enum UltraTabControlStyle { Default, Flat, PropertyPage, PropertyPageFlat, Wizard, Excel, StateButtons, NotePage, NotePageFlat, VisualStudio2005, BoxedFlat, Office2007Ribbon, Office2010 }
+    public enum UltraTabControlStyle { Default, Flat, Wizard, Excel, VisualStudio2005, BoxedFlat, Office2007Ribbon, Office2010 }
 
     public class TabHeaderAreaUIElement : UIElement
     {
@@ -152,8 +152,7 @@ namespace Infragistics.Win.UltraWinTabControl
 
     public class SelectedTabChangedEventArgs : EventArgs
     {
-        public SelectedTabChangedEventArgs(UltraTab previous, UltraTab tab) { PreviousSelectedTab = previous; Tab = tab; }
-        public UltraTab PreviousSelectedTab { get; }
+        public SelectedTabChangedEventArgs(UltraTab tab) { Tab = tab; }
         public UltraTab Tab { get; }
     }
 
@@ -169,7 +168,6 @@ namespace Infragistics.Win.UltraWinTabControl
         public UltraTabsCollection Tabs { get; }
         public UltraTabSharedControlsPage SharedControlsPage { get; set; }
         public Appearance ActiveTabAppearance { get; set; } = new Appearance();
-        public Appearance SelectedTabAppearance { get; set; } = new Appearance();
         public Appearance TabHeaderAreaAppearance { get; set; } = new Appearance();
         public Appearance TabListButtonAppearance { get; set; } = new Appearance();
         public Appearance ClientAreaAppearance { get; set; } = new Appearance();
@@ -206,13 +204,12 @@ namespace Infragistics.Win.UltraWinTabControl
                     SelectedTabChanging?.Invoke(this, changing);
                     if (changing.Cancel) return;
                 }
-                var previous = selected;
                 selected = value;
                 foreach (var t in Tabs) t.TabPage.Visible = t == selected;
                 if (SharedControlsPage != null && selected != null) { SharedControlsPage.Visible = true; SharedControlsPage.BringToFront(); }
                 LayoutPages();
                 Invalidate();
-                SelectedTabChanged?.Invoke(this, new SelectedTabChangedEventArgs(previous, selected));
+                SelectedTabChanged?.Invoke(this, new SelectedTabChangedEventArgs(selected));
             }
         }
 

@@ -10,7 +10,7 @@ using System.Windows.Forms;
 namespace Infragistics.Win.UltraWinToolbars
 {
     public enum DockedPosition { Top, Bottom, Left, Right, Floating }
-    public enum ToolDisplayStyle { Default, DefaultForToolType, ImageOnlyOnToolbars, ImageAndText, TextOnlyAlways, TextOnlyInMenus }
+    public enum ToolDisplayStyle { Default, ImageAndText, TextOnlyAlways }
     [Flags]
     public enum RuntimeCustomizationOptions { None = 0, All = -1 }
 
@@ -175,16 +175,6 @@ namespace Infragistics.Win.UltraWinToolbars
             if (!Tools.Contains(tool))
             {
                 tool.RootTool = Tools[tool.Key];
-            }
-        }
-
-        /// <summary>Raises ToolClick for the manager's tool of the key, as a click on its button does.</summary>
-        public void PerformToolClick(string key)
-        {
-            var tool = Tools[key];
-            if (tool != null && tool.SharedProps.Enabled)
-            {
-                ToolClick?.Invoke(this, new ToolClickEventArgs(tool));
             }
         }
 

@@ -13,11 +13,11 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinTree
 {
-    public enum NodeStyle { Default, Standard, CheckBox, CheckBoxTriState, OptionButton, Synchronized }
-    public enum SelectType { Default, None, Single, Extended, SingleAutoDrag, ExtendedAutoDrag }
+    public enum NodeStyle { Default, Standard, CheckBox, CheckBoxTriState, Synchronized }
+    public enum SelectType { Default, None, Single, Extended, SingleAutoDrag }
     public enum ScrollBounds { ScrollToLastItem, ScrollToFill, NoneOrFirst }
     public enum SortType { Default, None, Ascending, Descending }
-    public enum NodeDoubleClickAction { Default, None, ToggleExpansion, ToggleExpansionWhenExpansionIndicatorVisible }
+    public enum NodeDoubleClickAction { Default, None }
 
     /// <summary>Settings of a tree or of one node (a node's own override wins over the tree's).</summary>
     public class Override

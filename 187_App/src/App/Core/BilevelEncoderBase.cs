@@ -15,7 +15,7 @@ namespace App.Core
             this.invertPixels = invertPixels;
             // The invert buffer is allocated only when inversion is requested, so subclasses must
             // read it only under invertPixels.
-            this.invertBuffer = (this.invertPixels) ? TiffCodecs.PixelConverter.b(RasterLength) : null;
+            this.invertBuffer = (this.invertPixels) ? App.Metadata.PixelStorage.b(RasterLength) : null;
         }
         #endregion
 
@@ -32,9 +32,9 @@ namespace App.Core
             // Bit reversal is applied per finished byte, so the packing logic always works
             // MSB-first regardless of output order.
             if (this.bitsReversed)
-                this.outputStream.c(App.Metadata.ByteTranslation.a[this.pendingByte]);
+                this.outputStream.WriteByteValue(App.Metadata.ByteTranslation.a[this.pendingByte]);
             else
-                this.outputStream.c(this.pendingByte);
+                this.outputStream.WriteByteValue(this.pendingByte);
 
             this.pendingByte = 0;
         }

@@ -40,9 +40,9 @@ public override bool CanBeDetected(EndianStream stream)
 	if (!stream.CheckLength(4))
 		return false;
 
-	stream.a(IGByteOrder.LittleEndian);
+	stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 
-	short Type = stream.a();
+	short Type = stream.ReadInt16();
 	
 	if (Type == 19778 || Type == 16706) // 'BM' or 'BA'
 		return true;
@@ -50,9 +50,9 @@ public override bool CanBeDetected(EndianStream stream)
 
 	//  Old Windows and OS/2 BMPs do not have a file type marker.   Check the Header
 	//  Size to see if it matches the sizes of valid BMP header.
-	stream.Seek(-2, IGSeekOrigin.Current);
+	stream.Seek(-2, IGSeekOrigin.CURRENT);
 
-	int Size = stream.b9();
+	int Size = stream.ReadInt32();
 	switch(Size)
 	{
 		case 40: // Windows BMP header size
@@ -75,12 +75,12 @@ public override int GetPageCount(EndianStream stream, FormatOptions frmtOptions)
 
 	long pagePosition = stream.Position;
 
-	stream.a(IGByteOrder.LittleEndian);
+	stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 
 	// BMP specific header
 	OS2_BMP_ARRAY_HEADER header;
 
-	header.Type = stream.a();
+	header.Type = stream.ReadInt16();
 
 
 	// 'BA', OS/2 1.x and 2.x BMP Array Header
@@ -88,18 +88,18 @@ public override int GetPageCount(EndianStream stream, FormatOptions frmtOptions)
 	if (header.Type == 16706)
 	{
 		// Page headers are not verified here, pages are only counted.
-		stream.Seek(-2, IGSeekOrigin.Current);
+		stream.Seek(-2, IGSeekOrigin.CURRENT);
 
 		try
 		{
 			PageCount = 0;
 			do
 			{
-				header.Type = stream.a();
-				header.Size = stream.b9();
-				header.OffsetToNext = stream.b9();
-				header.ScreenWidth = stream.a();
-				header.ScreenHeight = stream.a();
+				header.Type = stream.ReadInt16();
+				header.Size = stream.ReadInt32();
+				header.OffsetToNext = stream.ReadInt32();
+				header.ScreenWidth = stream.ReadInt16();
+				header.ScreenHeight = stream.ReadInt16();
 
 				PageCount ++;
 				if (header.OffsetToNext == 0)
@@ -107,18 +107,18 @@ public override int GetPageCount(EndianStream stream, FormatOptions frmtOptions)
 
 				// Jump to the next page to skip padding bytes or
 				// to detect the damaged file faster
-				stream.Seek(pagePosition + header.OffsetToNext, IGSeekOrigin.Begin);
+				stream.Seek(pagePosition + header.OffsetToNext, IGSeekOrigin.BEGIN);
 			}
 			while (true);
 		}
 		catch(EndOfStreamException)
 		{
-			ImGearWarning.a(ImGearErrorCodes.ErrInvalidBMPPage, 
+			ImGearWarning.Warning(ImGearErrorCodes.PAGE_NOT_PRESENT, 
 								"BMP page corrupted. End of file occurred.");
 		}
 		finally
 		{
-			stream.Seek(0, IGSeekOrigin.Begin); // Restore
+			stream.Seek(0, IGSeekOrigin.BEGIN); // Restore
 		}
 	}
 
@@ -147,7 +147,7 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 
 	// Calculate resolution and size
 	ImGearResolution res = default(ImGearResolution);
-	res.Units = ImGearResolutionUnits.ResolutionUnitsDefault;
+	res.Units = ImGearResolutionUnits.NO_ABS;
 
 	ImGearRasterPage imPage = null;
 
@@ -198,13 +198,13 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 	{
 		case 1: // 1BPP
 			planeBits = new int[1] {1};	
-			imPage = new  ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsBINARY), planeBits, false);
+			imPage = new  ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), planeBits, false);
 			header2.Decoder = NewDecode1;
 			break;
 		
 		case 4: // 4BPP
 			planeBits = new int[1] {4};	
-			imPage = new  ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsBINARY), planeBits, false);
+			imPage = new  ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), planeBits, false);
 			if (compression == 0)
 				header2.Decoder = NewDecode4;
 			else //RLE4
@@ -213,14 +213,14 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 				if (header2.UpsideDown)
 				{
 					header2.UpsideDown = false;
-					ImGearWarning.a(ImGearErrorCodes.Warning_NotSupportedBMPUpsideDown, "UpsideDown is not supported for RLE.");
+					ImGearWarning.Warning(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "UpsideDown is not supported for RLE.");
 				}
 			}
 			break;
 			
 		case 8: // 8BPP
 			planeBits = new int[1] {8};	
-			imPage = new  ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsBINARY), planeBits, false);
+			imPage = new  ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), planeBits, false);
 			if (compression == 0)
 				header2.Decoder = NewDecode8;
 			else //RLE8
@@ -228,7 +228,7 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 				header2.Decoder = DecodeRLE8;
 				if (header2.UpsideDown)
 				{
-					ImGearWarning.a(ImGearErrorCodes.Warning_NotSupportedBMPUpsideDown, "UpsideDown is not supported for RLE");
+					ImGearWarning.Warning(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "UpsideDown is not supported for RLE");
 					header2.UpsideDown = false;
 				}
 			}
@@ -238,7 +238,7 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 			if (header2.Gray12)
 			{
 				planeBits = new int[1] {12};	
-				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsGRAY), planeBits, false);
+				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), planeBits, false);
 				header2.Decoder = NewDecodeGray16;
 			}
 			else
@@ -246,14 +246,14 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 				planeBits = new int[3] {this.CountMaskBits(header2.red_mask), 
 										this.CountMaskBits(header2.green_mask), 
 										this.CountMaskBits(header2.blue_mask)};	
-				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsRGB), planeBits, false);
+				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), planeBits, false);
 				header2.Decoder = NewDecodeRGB16;
 			}
 			break;
 	
 		case 24: // 24BPP
 			planeBits = new int[3] {8, 8, 8};	
-			imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsRGB), planeBits, false);
+			imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), planeBits, false);
 			header2.Decoder = NewDecodeRGB24;
 			break;
 
@@ -262,7 +262,7 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 			{
 				// Only the R,G,B channels are used, the 4th byte is ignored.
 				planeBits = new int[3] {8, 8, 8};	
-				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.gcsRGB), planeBits, false);
+				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), planeBits, false);
 				header2.Decoder = NewDecodeRGB32;
 			}
 			else
@@ -284,9 +284,9 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 						planeBits[3] = 0;
 				}
 
-				ImGearColorSpaceIDs val = ImGearColorSpaceIDs.gcsRGB;
+				ImGearColorSpaceIDs val = ImGearColorSpaceIDs.RGB;
 				if (header2.alpha_mask != 0)
-					val = ImGearColorSpaceIDs.gcsRGB_ALPHA;
+					val = ImGearColorSpaceIDs.RGBA;
 				imPage = new ImGearRasterPage(wid, hei, new ImGearColorSpace(val), planeBits, false);
 				header2.Decoder = NewDecodeRGB32Bitfields;
 			}
@@ -306,12 +306,12 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 			header2.Compression = ImGearCompressions.NONE;
 			break;
 		default:
-			header2.Compression = ImGearCompressions.UNKNOWN;
+			header2.Compression = ImGearCompressions.AUTO;
 			break;
 	}
 
 	((ImGearPage)imPage).DIB.ImageResolution = res;
-	((ImGearPage)imPage).Metadata.Child = ((FormatInfoBase)header2).a();
+	((ImGearPage)imPage).Metadata.Child = ((FormatInfoBase)header2).Metadata;
 
 	return imPage;
 }
@@ -320,7 +320,7 @@ public override ImGearRasterPage CreatePage(FormatInfoBase header)
 // Entries that the file doesn't hold are set to black.
 private ImGearRGBQuad[] ReadPalette(EndianStream stream, int bitCount, int colorsUsed, bool hasReserved)
 {
-	int paletteSize = RasterMath.n(bitCount);
+	int paletteSize = PaletteHelper.GetEntryCount(bitCount);
 	int missingEntries = 0;
 
 	if (paletteSize == 0)
@@ -331,7 +331,7 @@ private ImGearRGBQuad[] ReadPalette(EndianStream stream, int bitCount, int color
 		// The color table must fit in the stream
 		int entrySize = hasReserved ? 4 : 3;
 		if (colorsUsed > int.MaxValue / entrySize || !stream.CheckLength(colorsUsed * entrySize))
-			ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid ClrUsed tag.", colorsUsed);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid ClrUsed tag.", colorsUsed);
 		paletteSize = colorsUsed;
 	}
 	else if (colorsUsed > 0 && colorsUsed < paletteSize)
@@ -378,21 +378,21 @@ public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int header
 
 	header.Type = 1;
 	header.bmi.biSize = headerSize;
-	header.bmi.biWidth = stream.b9();
-	header.bmi.biHeight = stream.b9();
-	header.bmi.biPlanes = stream.a();
-	header.bmi.biBitCount = stream.a();
-	header.bmi.biCompression = stream.b9();
-	header.bmi.biSizeImage = stream.b9();
-	header.bmi.biXPelsPerMeter = stream.b9();
-	header.bmi.biYPelsPerMeter = stream.b9();
-	header.bmi.biClrUsed = stream.b9();
-	header.bmi.biClrImportant = stream.b9();
+	header.bmi.biWidth = stream.ReadInt32();
+	header.bmi.biHeight = stream.ReadInt32();
+	header.bmi.biPlanes = stream.ReadInt16();
+	header.bmi.biBitCount = stream.ReadInt16();
+	header.bmi.biCompression = stream.ReadInt32();
+	header.bmi.biSizeImage = stream.ReadInt32();
+	header.bmi.biXPelsPerMeter = stream.ReadInt32();
+	header.bmi.biYPelsPerMeter = stream.ReadInt32();
+	header.bmi.biClrUsed = stream.ReadInt32();
+	header.bmi.biClrImportant = stream.ReadInt32();
 
 	switch (header.bmi.biBitCount)
 	{
 		case 0:
-			ImGearException.ThrowError(ImGearErrorCodes.ErrNotSupported, "JPEG/PNG compressions are not supported for BMP files.");
+			ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "JPEG/PNG compressions are not supported for BMP files.");
 			break;
 
 		case 1:
@@ -404,32 +404,32 @@ public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int header
 			break;
 
 		default:
-			ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid BitCount tag.", (int)header.bmi.biBitCount);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid BitCount tag.", (int)header.bmi.biBitCount);
 			break;
 	}
 
 	if (readMetaData)
 	{
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cbFix, header.bmi.biSize, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cx, header.bmi.biWidth, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cy, header.bmi.biHeight, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cPlanes, header.bmi.biPlanes, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cBitCount, header.bmi.biBitCount, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_ulCompression, header.bmi.biCompression, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cxResolution, header.bmi.biXPelsPerMeter, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cyResolution, header.bmi.biYPelsPerMeter, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cClrUsed, header.bmi.biClrUsed, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
-		header.a().Children.Add(
-			new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cClrImportant, header.bmi.biClrImportant, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.SIZE, header.bmi.biSize, ImGearNativeDataTypes.UINT32, true));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.WIDTH, header.bmi.biWidth, ImGearNativeDataTypes.UINT32, true));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.HEIGHT, header.bmi.biHeight, ImGearNativeDataTypes.UINT32, true));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.PLANES, header.bmi.biPlanes, ImGearNativeDataTypes.UINT16, true));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.BITCOUNT, header.bmi.biBitCount, ImGearNativeDataTypes.UINT16, true));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.COMPRESSION, header.bmi.biCompression, ImGearNativeDataTypes.UINT32, true));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.XPELSPERMETER, header.bmi.biXPelsPerMeter, ImGearNativeDataTypes.UINT32, true));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.YPELSPERMETER, header.bmi.biYPelsPerMeter, ImGearNativeDataTypes.UINT32, true));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.CLRUSED, header.bmi.biClrUsed, ImGearNativeDataTypes.UINT32, false));
+		header.Metadata.Children.Add(
+			new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.CLRIMPORTANT, header.bmi.biClrImportant, ImGearNativeDataTypes.UINT32, false));
 	}
 
 	switch (header.bmi.biBitCount)
@@ -438,12 +438,12 @@ public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int header
 		case 4:
 		case 8:
 			if (header.bmi.biCompression != 0 && header.bmi.biCompression != 1 && header.bmi.biCompression != 2)
-				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid Compression tag.", header.bmi.biCompression);
 			break;
 
 		case 24:
 			if (header.bmi.biCompression != 0)
-				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid Compression tag.", header.bmi.biCompression);
 			break;
 
 		case 16:
@@ -454,8 +454,8 @@ public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int header
 					{
 						header.Gray12 = true;
 						header.bmi.biClrUsed = 0;
-						header.gray_mask_1 = stream.b9();
-						header.gray_mask_2 = stream.b9();
+						header.gray_mask_1 = stream.ReadInt32();
+						header.gray_mask_2 = stream.ReadInt32();
 					}
 					else
 					{
@@ -467,11 +467,11 @@ public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int header
 					break;
 
 				case 3: // Bit fields
-					header.red_mask = stream.b9();
-					header.green_mask = stream.b9();
-					header.blue_mask = stream.b9();
+					header.red_mask = stream.ReadInt32();
+					header.green_mask = stream.ReadInt32();
+					header.blue_mask = stream.ReadInt32();
 					if (header.red_mask == 0 || header.blue_mask == 0 || header.green_mask == 0)
-						ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "BitField mask can't be 0.");
+						ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "BitField mask can't be 0.");
 
 					// Overlapping masks are replaced by 5-6-5 masks
 					if ((header.red_mask & header.green_mask) != 0 || (header.red_mask & header.blue_mask) != 0 || (header.green_mask & header.blue_mask) != 0)
@@ -483,7 +483,7 @@ public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int header
 					break;
 
 				default:
-					ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid Compression tag.", header.bmi.biCompression);
 					break;
 			}
 			break;
@@ -493,11 +493,11 @@ public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int header
 			{
 				if (header.bmi.biCompression == 3) // Bit fields
 				{
-					header.red_mask = stream.b9();
-					header.green_mask = stream.b9();
-					header.blue_mask = stream.b9();
+					header.red_mask = stream.ReadInt32();
+					header.green_mask = stream.ReadInt32();
+					header.blue_mask = stream.ReadInt32();
 					if (header.red_mask == 0 || header.blue_mask == 0 || header.green_mask == 0)
-						ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "BitField mask can't be 0.");
+						ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "BitField mask can't be 0.");
 
 					// Overlapping masks are replaced by 8-8-8 masks
 					if ((header.red_mask & header.green_mask) != 0 || (header.red_mask & header.blue_mask) != 0 || (header.green_mask & header.blue_mask) != 0)
@@ -509,7 +509,7 @@ public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int header
 				}
 				else
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid Compression tag.", header.bmi.biCompression);
 				}
 			}
 			break;
@@ -518,7 +518,7 @@ public void ReadInfoHeader(EndianStream stream, BmpPageHeader header, int header
 	// Skip the rest of a larger (V4 or V5) header; the size field was read before this header.
 	long bytesRead = stream.Position - headerStart;
 	if (bytesRead < headerSize - 4)
-		stream.Seek(headerSize - bytesRead - 4, IGSeekOrigin.Current);
+		stream.Seek(headerSize - bytesRead - 4, IGSeekOrigin.CURRENT);
 
 	clrTab = this.ReadPalette(stream, header.bmi.biBitCount, header.bmi.biClrUsed, true);
 }
@@ -533,12 +533,12 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 
 	header.Offset = stream.Position;
 
-	stream.a(IGByteOrder.LittleEndian);
+	stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 
-	header.a(new ImGearMetadataTree(ImGearMetadataFormats.gmtBMP, 1));
+	header.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.BMP, 1);
 
 	//  Read BMP specific header
-	header.bmf.bfType = stream.a();
+	header.bmf.bfType = stream.ReadInt16();
 
 	int bitmapCoreHeaderSize;
 
@@ -552,31 +552,31 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 
 		// Skip unwanted pages
 		// Doesn't check header validity here.   Only checks page numbers
-		stream.Seek(-2, IGSeekOrigin.Current);
+		stream.Seek(-2, IGSeekOrigin.CURRENT);
 		for (int ctr=0; ctr<=pageNum; ctr++)
 		{
-			skipType = stream.a();
-			skipSize = stream.b9();
-			offsetToNext = stream.b9();
-			screenWidth = stream.a();
-			screenHeight = stream.a();
+			skipType = stream.ReadInt16();
+			skipSize = stream.ReadInt32();
+			offsetToNext = stream.ReadInt32();
+			screenWidth = stream.ReadInt16();
+			screenHeight = stream.ReadInt16();
 
 			if (ctr < pageNum)
 			{
 				if (offsetToNext == 0)
 				{
 					// No more pages to seek to
-					ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPPage, "Requested page doesn't exist in the file.", ctr, pageNum);
+					ImGearException.ThrowError(ImGearErrorCodes.PAGE_NOT_PRESENT, "Requested page doesn't exist in the file.", ctr, pageNum);
 				}
 				else
 				{
-					stream.Seek(header.Offset + offsetToNext, IGSeekOrigin.Begin);
+					stream.Seek(header.Offset + offsetToNext, IGSeekOrigin.BEGIN);
 				}
 			}
 		}
 
 		// The current BMP page is found. Read the bitmap header of the page
-		header.bmf.bfType = stream.a();
+		header.bmf.bfType = stream.ReadInt16();
 	}
 
 
@@ -584,25 +584,25 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 	if (header.bmf.bfType != 0x4D42) // 'BM'
 	{
 		// Old Windows and OS/2 BMPs do not have a file type marker.
-		stream.Seek(-2, IGSeekOrigin.Current);
+		stream.Seek(-2, IGSeekOrigin.CURRENT);
 
 		// the file has the header size as the first 4 bytes, check it
-		bitmapCoreHeaderSize = stream.b9();
+		bitmapCoreHeaderSize = stream.ReadInt32();
 
 		// No file header, just a bitmap header
 		header.bmf.bfOffBits = 0;
 
 		// Only Windows info headers are accepted without a file header
 		if (bitmapCoreHeaderSize != 40 && bitmapCoreHeaderSize != 108 && bitmapCoreHeaderSize != 124)
-			ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Size tag.", bitmapCoreHeaderSize);
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid Size tag.", bitmapCoreHeaderSize);
 	} //if
 	else //  filetype OK, get the rest of the header
 	{
-		header.bmf.bfSize = stream.b9();
-		header.bmf.bfReserved1 = stream.a();
-		header.bmf.bfReserved2 = stream.a();
-		header.bmf.bfOffBits = stream.b9() + (int)header.Offset; // offset to beginning of image data
-		bitmapCoreHeaderSize = stream.b9();
+		header.bmf.bfSize = stream.ReadInt32();
+		header.bmf.bfReserved1 = stream.ReadInt16();
+		header.bmf.bfReserved2 = stream.ReadInt16();
+		header.bmf.bfOffBits = stream.ReadInt32() + (int)header.Offset; // offset to beginning of image data
+		bitmapCoreHeaderSize = stream.ReadInt32();
 	} //else //  filetype OK
 
 	switch (bitmapCoreHeaderSize)
@@ -611,10 +611,10 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 		header.Type = 0;
 
 		header.bmc.bcSize = bitmapCoreHeaderSize;
-		header.bmc.bcWidth = stream.a();
-		header.bmc.bcHeight = stream.a();
-		header.bmc.bcPlanes = stream.a();
-		header.bmc.bcBitCount = stream.a();
+		header.bmc.bcWidth = stream.ReadInt16();
+		header.bmc.bcHeight = stream.ReadInt16();
+		header.bmc.bcPlanes = stream.ReadInt16();
+		header.bmc.bcBitCount = stream.ReadInt16();
 
 		switch (header.bmc.bcBitCount)
 		{
@@ -624,16 +624,16 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 			case 24:
 				if (readMetaData)
 				{
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cbFix, header.bmc.bcSize, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cx, header.bmc.bcWidth, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cy, header.bmc.bcHeight, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cPlanes, header.bmc.bcPlanes, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cBitCount, header.bmc.bcBitCount, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.SIZE, header.bmc.bcSize, ImGearNativeDataTypes.UINT32, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.WIDTH, header.bmc.bcWidth, ImGearNativeDataTypes.UINT16, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.HEIGHT, header.bmc.bcHeight, ImGearNativeDataTypes.UINT16, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.PLANES, header.bmc.bcPlanes, ImGearNativeDataTypes.UINT16, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.BITCOUNT, header.bmc.bcBitCount, ImGearNativeDataTypes.UINT16, true));
 				}
 
 				// Core palettes have 3 bytes per entry
@@ -641,7 +641,7 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 				break;
 
 			default:
-				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid BitCount tag.", (int)header.bmc.bcBitCount);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid BitCount tag.", (int)header.bmc.bcBitCount);
 				break;
 		}
 		break;
@@ -656,24 +656,24 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 		header.Type = 2;
 
 		header.bmi2.cbFix = bitmapCoreHeaderSize;
-		header.bmi2.cx = stream.b9();
-		header.bmi2.cy = stream.b9();
-		header.bmi2.cPlanes = stream.a();
-		header.bmi2.cBitCount = stream.a();
-		header.bmi2.ulCompression = stream.b9();
-		header.bmi2.cbImage = stream.b9();
-		header.bmi2.cxResolution = stream.b9();
-		header.bmi2.cyResolution = stream.b9();
-		header.bmi2.cClrUsed = stream.b9();
-		header.bmi2.cClrImportant = stream.b9();
-		header.bmi2.usUnits = stream.a();
-		header.bmi2.usReserved = stream.a();
-		header.bmi2.usRecording = stream.a();
-		header.bmi2.usRendering = stream.a();
-		header.bmi2.cSize1 = stream.b9();
-		header.bmi2.cSize2 = stream.b9();
-		header.bmi2.ulColorEncoding = stream.b9();
-		header.bmi2.ulIdentifier = stream.b9();
+		header.bmi2.cx = stream.ReadInt32();
+		header.bmi2.cy = stream.ReadInt32();
+		header.bmi2.cPlanes = stream.ReadInt16();
+		header.bmi2.cBitCount = stream.ReadInt16();
+		header.bmi2.ulCompression = stream.ReadInt32();
+		header.bmi2.cbImage = stream.ReadInt32();
+		header.bmi2.cxResolution = stream.ReadInt32();
+		header.bmi2.cyResolution = stream.ReadInt32();
+		header.bmi2.cClrUsed = stream.ReadInt32();
+		header.bmi2.cClrImportant = stream.ReadInt32();
+		header.bmi2.usUnits = stream.ReadInt16();
+		header.bmi2.usReserved = stream.ReadInt16();
+		header.bmi2.usRecording = stream.ReadInt16();
+		header.bmi2.usRendering = stream.ReadInt16();
+		header.bmi2.cSize1 = stream.ReadInt32();
+		header.bmi2.cSize2 = stream.ReadInt32();
+		header.bmi2.ulColorEncoding = stream.ReadInt32();
+		header.bmi2.ulIdentifier = stream.ReadInt32();
 
 		switch (header.bmi2.cBitCount)
 		{
@@ -683,40 +683,40 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 			case 24:
 				if(readMetaData)
 				{
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cbFix, header.bmi2.cbFix, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cx, header.bmi2.cx, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cy, header.bmi2.cy, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cPlanes, header.bmi2.cPlanes, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cBitCount, header.bmi2.cBitCount, ImGearNativeDataTypes.IG_DATATYPE_SHORT, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_ulCompression, header.bmi2.ulCompression, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cxResolution, header.bmi2.cxResolution, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cyResolution, header.bmi2.cyResolution, ImGearNativeDataTypes.IG_DATATYPE_LONG, true));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cClrUsed, header.bmi2.cClrUsed, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cClrImportant, header.bmi2.cClrImportant, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_usUnits, header.bmi2.usUnits, ImGearNativeDataTypes.IG_DATATYPE_SHORT, false));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_usRecording, header.bmi2.usRecording, ImGearNativeDataTypes.IG_DATATYPE_SHORT, false));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_usRendering, header.bmi2.usRendering, ImGearNativeDataTypes.IG_DATATYPE_SHORT, false));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cSize1, header.bmi2.cSize1, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_cSize2, header.bmi2.cSize2, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_ulColorEncoding, header.bmi2.ulColorEncoding, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
-					header.a().Children.Add(
-						new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_ulIdentifier, header.bmi2.ulIdentifier, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.SIZE, header.bmi2.cbFix, ImGearNativeDataTypes.UINT32, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.WIDTH, header.bmi2.cx, ImGearNativeDataTypes.UINT32, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.HEIGHT, header.bmi2.cy, ImGearNativeDataTypes.UINT32, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.PLANES, header.bmi2.cPlanes, ImGearNativeDataTypes.UINT16, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.BITCOUNT, header.bmi2.cBitCount, ImGearNativeDataTypes.UINT16, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.COMPRESSION, header.bmi2.ulCompression, ImGearNativeDataTypes.UINT32, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.XPELSPERMETER, header.bmi2.cxResolution, ImGearNativeDataTypes.UINT32, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.YPELSPERMETER, header.bmi2.cyResolution, ImGearNativeDataTypes.UINT32, true));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.CLRUSED, header.bmi2.cClrUsed, ImGearNativeDataTypes.UINT32, false));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.CLRIMPORTANT, header.bmi2.cClrImportant, ImGearNativeDataTypes.UINT32, false));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.UNITS, header.bmi2.usUnits, ImGearNativeDataTypes.UINT16, false));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.RECORDING, header.bmi2.usRecording, ImGearNativeDataTypes.UINT16, false));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.RENDERING, header.bmi2.usRendering, ImGearNativeDataTypes.UINT16, false));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.SIZE1, header.bmi2.cSize1, ImGearNativeDataTypes.UINT32, false));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.SIZE2, header.bmi2.cSize2, ImGearNativeDataTypes.UINT32, false));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.COLORENCODING, header.bmi2.ulColorEncoding, ImGearNativeDataTypes.UINT32, false));
+					header.Metadata.Children.Add(
+						new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.IDENTIFIER, header.bmi2.ulIdentifier, ImGearNativeDataTypes.UINT32, false));
 				}
 
 				if (header.bmi2.cBitCount <= 8)
@@ -733,7 +733,7 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 				}
 				break;
 			default:
-				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPBitCount, "Invalid BitCount tag.", (int)header.bmi2.cBitCount);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_BITCOUNT_FOR_FORMAT, "Invalid BitCount tag.", (int)header.bmi2.cBitCount);
 				break;
 		}
 
@@ -745,26 +745,26 @@ public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bo
 			case 8:
 			case 24:
 				if (header.bmi.biCompression != 0)
-					ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid Compression tag.", header.bmi.biCompression);
 				break;
 
 			default:
-				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Compression tag.", header.bmi.biCompression);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid Compression tag.", header.bmi.biCompression);
 				break;
 		}
 		break;
 
 	default:
-		ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidBMPHeader, "Invalid Size tag.", bitmapCoreHeaderSize);
+		ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid Size tag.", bitmapCoreHeaderSize);
 		break;
 	} //switch
 
 	if (readMetaData)
 	{
-		header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.gmtBMP, (int)ImGearBMPTagIDs.gtBMP_Type, header.Type, ImGearNativeDataTypes.IG_DATATYPE_LONG, false));
+		header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, (int)ImGearBMPTagIDs.TYPE, header.Type, ImGearNativeDataTypes.UINT32, false));
 	}
 
-	header.a(clrTab);
+	header.Palette = clrTab;
 
 	return header;
 }
@@ -775,51 +775,51 @@ public override void DecodePixels(ImGearRasterPage page, EndianStream stream, Fo
 	BmpPageHeader frameOptions = (BmpPageHeader)header;
 
 	if (frameOptions.bmf.bfOffBits != 0)
-		stream.Seek(frameOptions.bmf.bfOffBits, IGSeekOrigin.Begin);
+		stream.Seek(frameOptions.bmf.bfOffBits, IGSeekOrigin.BEGIN);
 
 	frameOptions.Decoder(page, stream, frameOptions);
 }
 
 private void NewDecode1(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
-	DibRowWriter dib = (DibRowWriter)((ImGearPage)page).DIB;
+	RunLengthDib dib = (RunLengthDib)((ImGearPage)page).DIB;
 
 	int span = ComputeRowWidth(dib.Width, 1);
 	byte[] buff = new byte[span];
 
-	int[] bitfieldsBuffer = PixelConverter.b(dib.Width);
+	int[] bitfieldsBuffer = PixelStorage.b(dib.Width);
 
 	try
 	{
 		for (int row = 0; row < dib.Height; row++)
 		{			
 			stream.Read(buff, 0, span);
-			PixelConverter.a(buff, 0, bitfieldsBuffer, dib.Width);
+			PixelStorage.a(buff, 0, bitfieldsBuffer, dib.Width);
 
 			if (header.UpsideDown)
 			{
-				dib.a[row] = PixelConverter.b(bitfieldsBuffer);
+				dib.RowRuns[row] = PixelStorage.PackRow(bitfieldsBuffer);
 			}
 			else
 			{
-				dib.a[dib.Height - 1 - row] = PixelConverter.b(bitfieldsBuffer);
+				dib.RowRuns[dib.Height - 1 - row] = PixelStorage.PackRow(bitfieldsBuffer);
 			}
 		}		
 	}
 	catch (EndOfStreamException)
 	{
-		ImGearWarning.a(ImGearErrorCodes.Warning_CorruptedBMPPixels, "BMP file pixel data read failed.");
+		ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "BMP file pixel data read failed.");
 	}
 	finally
 	{
-		stream.Seek(0, IGSeekOrigin.Begin);
+		stream.Seek(0, IGSeekOrigin.BEGIN);
 	}
 }
 
 
 private void NewDecode4(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
-	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	ArrayDIB dib = (ArrayDIB)((ImGearPage)page).DIB;
 	int span = ComputeRowWidth(dib.Width, 4);
 	byte[] buff = new byte[span];
 
@@ -840,7 +840,7 @@ private void NewDecode4(ImGearRasterPage page, EndianStream stream, BmpPageHeade
 
 private void NewDecode8(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
-	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	ArrayDIB dib = (ArrayDIB)((ImGearPage)page).DIB;
 
 	int span = ComputeRowWidth(dib.Width, 8);
 
@@ -865,7 +865,7 @@ private void NewDecode8(ImGearRasterPage page, EndianStream stream, BmpPageHeade
 
 private void NewDecodeRGB24(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
-	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	ArrayDIB dib = (ArrayDIB)((ImGearPage)page).DIB;
 	int span = ComputeRowWidth(dib.Width, 24);
 
 	try
@@ -885,18 +885,18 @@ private void NewDecodeRGB24(ImGearRasterPage page, EndianStream stream, BmpPageH
 	}
 	catch (EndOfStreamException)
 	{
-		ImGearWarning.a(ImGearErrorCodes.Warning_CorruptedBMPPixels, "BMP file pixel data read failed.");
+		ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "BMP file pixel data read failed.");
 	}
 	finally
 	{
-		stream.Seek(0, IGSeekOrigin.Begin);
+		stream.Seek(0, IGSeekOrigin.BEGIN);
 	}
 }
 
 
 private void NewDecodeRGB32(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
-	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	ArrayDIB dib = (ArrayDIB)((ImGearPage)page).DIB;
 
 	int span = ComputeRowWidth(dib.Width, 32);
 	byte[] lineArray = new byte[span];
@@ -919,13 +919,13 @@ private void NewDecodeRGB32(ImGearRasterPage page, EndianStream stream, BmpPageH
 private void NewDecodeGray16(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
 	// The custom 12-bit gray format is not supported.
-	ImGearException.ThrowError(ImGearErrorCodes.ErrNotSupported, "Custom 12-bit gray BMP format is not supported.");
+	ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "Custom 12-bit gray BMP format is not supported.");
 }
 
 
 private void NewDecodeRGB16(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
-	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	ArrayDIB dib = (ArrayDIB)((ImGearPage)page).DIB;
 	int span = ComputeRowWidth(dib.Width, 16);
 
 	// record length is DWORD aligned
@@ -942,11 +942,11 @@ private void NewDecodeRGB16(ImGearRasterPage page, EndianStream stream, BmpPageH
 			lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
 
 		for (int i = 0; i < dib.Width; i++)
-			buff[i] = stream.a();
+			buff[i] = stream.ReadInt16();
 
 		if (padding > 0)
 		{
-			stream.Seek(padding, IGSeekOrigin.Current);
+			stream.Seek(padding, IGSeekOrigin.CURRENT);
 		}
 
 		PixelConverter.a(buff, lineArrayRef.Content as byte[], lineArrayRef.Offset, dib.Width, header.red_mask, header.green_mask, header.blue_mask);
@@ -956,7 +956,7 @@ private void NewDecodeRGB16(ImGearRasterPage page, EndianStream stream, BmpPageH
 
 private void NewDecodeRGB32Bitfields(ImGearRasterPage page, EndianStream stream, BmpPageHeader header)
 {
-	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	ArrayDIB dib = (ArrayDIB)((ImGearPage)page).DIB;
 	int span = ComputeRowWidth(dib.Width, 32);
 
 	// record length is DWORD aligned
@@ -973,11 +973,11 @@ private void NewDecodeRGB32Bitfields(ImGearRasterPage page, EndianStream stream,
 			lineArrayRef = dib.GetRaster(dib.Height - 1 - row);
 
 		for (int i = 0; i < dib.Width; i++)
-			buff[i] = stream.b9();
+			buff[i] = stream.ReadInt32();
 
 		if (padding > 0)
 		{
-			stream.Seek(padding, IGSeekOrigin.Current);
+			stream.Seek(padding, IGSeekOrigin.CURRENT);
 		}
 
 		PixelConverter.a(buff, lineArrayRef.Content as byte[], lineArrayRef.Offset, dib.Width, header.red_mask, header.green_mask, header.blue_mask, header.alpha_mask);
@@ -988,7 +988,7 @@ private void NewDecodeRGB32Bitfields(ImGearRasterPage page, EndianStream stream,
 
 private void DecodeRLE8(ImGearRasterPage page, EndianStream Stream, BmpPageHeader header)
 {
-	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	ArrayDIB dib = (ArrayDIB)((ImGearPage)page).DIB;
 	int width = ComputeRowWidth(dib.Width, 8);
 	Rle8Decoder state = new Rle8Decoder();
 
@@ -1008,18 +1008,18 @@ private void DecodeRLE8(ImGearRasterPage page, EndianStream Stream, BmpPageHeade
 	}
 	catch (EndOfStreamException)
 	{
-		ImGearWarning.a(ImGearErrorCodes.Warning_CorruptedBMPPixels, "BMP file pixel data read failed.");
+		ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "BMP file pixel data read failed.");
 	}
 	finally
 	{
-		Stream.Seek(0, IGSeekOrigin.Begin);
+		Stream.Seek(0, IGSeekOrigin.BEGIN);
 	}
 
 }
 
 private void DecodeRLE4(ImGearRasterPage page, EndianStream Stream, BmpPageHeader header)
 {
-	DibBuffer dib = (DibBuffer)((ImGearPage)page).DIB;
+	ArrayDIB dib = (ArrayDIB)((ImGearPage)page).DIB;
 	Rle4Decoder state = new Rle4Decoder();
 	int width = ComputeRowWidth(dib.Width, 8);
 	byte[] buff = new byte[width];
@@ -1041,11 +1041,11 @@ private void DecodeRLE4(ImGearRasterPage page, EndianStream Stream, BmpPageHeade
 	}
 	catch (EndOfStreamException)
 	{
-		ImGearWarning.a(ImGearErrorCodes.Warning_CorruptedBMPPixels, "BMP file pixel data read failed.");
+		ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "BMP file pixel data read failed.");
 	}
 	finally
 	{
-		Stream.Seek(0, IGSeekOrigin.Begin);
+		Stream.Seek(0, IGSeekOrigin.BEGIN);
 	}
 
 }
@@ -1081,17 +1081,17 @@ private void WritePalette(ImGearRGBQuad[] clrTab, EndianStream stream, bool rev)
 	if (rev)
 		for (int i = 0; i < clrTab.Length; i++)
 		{
-		    stream.c(clrTab[i].Blue);
-		    stream.c(clrTab[i].Green);
-		    stream.c(clrTab[i].Red);
-		    stream.c(clrTab[i].Reserved);
+		    stream.WriteByteValue(clrTab[i].Blue);
+		    stream.WriteByteValue(clrTab[i].Green);
+		    stream.WriteByteValue(clrTab[i].Red);
+		    stream.WriteByteValue(clrTab[i].Reserved);
 		}
 	else
 		for (int i = 0; i < clrTab.Length; i++)
 		{
-		    stream.c(clrTab[i].Blue);
-		    stream.c(clrTab[i].Green);
-		    stream.c(clrTab[i].Red);
+		    stream.WriteByteValue(clrTab[i].Blue);
+		    stream.WriteByteValue(clrTab[i].Green);
+		    stream.WriteByteValue(clrTab[i].Red);
 		}
 }
 
@@ -1118,44 +1118,44 @@ public BmpMetadataValues ReadBmpMetadata(ImGearRasterPage page, ImGearMetadataFo
 					continue;
 
 				ImGearMetadataLeaf metaNode = (ImGearMetadataLeaf)leaf;
-				if (metaNode.Format != ImGearMetadataFormats.gmtBMP || !(metaNode.Data is int))
+				if (metaNode.Format != ImGearMetadataFormats.BMP || !(metaNode.Data is int))
 					break;
 
 				switch ((ImGearBMPTagIDs)metaNode.Tag)
 				{
-					case ImGearBMPTagIDs.gtBMP_cClrUsed:
+					case ImGearBMPTagIDs.CLRUSED:
 						clrHeader.ClrUsed = metaNode.Data;
 						break;
 
-					case ImGearBMPTagIDs.gtBMP_cClrImportant:
+					case ImGearBMPTagIDs.CLRIMPORTANT:
 						clrHeader.ClrImportant = metaNode.Data;
 						break;
 
-					case ImGearBMPTagIDs.gtBMP_usRecording:
+					case ImGearBMPTagIDs.RECORDING:
 						clrHeader.Recording = metaNode.Data;
 						break;
 
-					case ImGearBMPTagIDs.gtBMP_usRendering:
+					case ImGearBMPTagIDs.RENDERING:
 						clrHeader.Rendering = metaNode.Data;
 						break;
 
-					case ImGearBMPTagIDs.gtBMP_cSize1:
+					case ImGearBMPTagIDs.SIZE1:
 						clrHeader.Size1 = metaNode.Data;
 						break;
 
-					case ImGearBMPTagIDs.gtBMP_cSize2:
+					case ImGearBMPTagIDs.SIZE2:
 						clrHeader.Size2 = metaNode.Data;
 						break;
 
-					case ImGearBMPTagIDs.gtBMP_ulColorEncoding:
+					case ImGearBMPTagIDs.COLORENCODING:
 						clrHeader.ColorEncoding = metaNode.Data;
 						break;
 
-					case ImGearBMPTagIDs.gtBMP_ulIdentifier:
+					case ImGearBMPTagIDs.IDENTIFIER:
 						clrHeader.Identifier = metaNode.Data;
 						break;
 
-					case ImGearBMPTagIDs.gtBMP_usUnits:
+					case ImGearBMPTagIDs.UNITS:
 						clrHeader.Units = metaNode.Data;
 						break;
 				}
@@ -1172,9 +1172,9 @@ private void EncodePackedRow(ImGearRasterPage page, EndianStream stream, Convers
 	ImGearArrayRef lineArrayRef;
 	ImGearDIB dib = ((ImGearPage)page).DIB;
 
-	lineArrayRef = planesAccessor.a(dib, l, planesAccessor);
-	PixelConverter.a((int[])lineArrayRef.Content, paramOffset.outputBuffer, lineArrayRef.Offset, paramOffset.outputSize);
-	stream.d(paramOffset.outputBuffer);
+	lineArrayRef = planesAccessor.RowFetcher(dib, l, planesAccessor);
+	PixelStorage.a((int[])lineArrayRef.Content, paramOffset.outputBuffer, lineArrayRef.Offset, paramOffset.outputSize);
+	stream.WriteBytes(paramOffset.outputBuffer);
 }
 
 // Converts a row of pixels to palette indexes in the output buffer and writes it.
@@ -1182,11 +1182,11 @@ private void EncodePaletteRow(ImGearRasterPage page, EndianStream stream, Conver
 {
 	ImGearArrayRef lineArrayRef;
 
-	lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+	lineArrayRef = planesAccessor.RowFetcher(((ImGearPage)page).DIB, l, planesAccessor);
 
 	PixelConverter.h((byte[])lineArrayRef.Content, lineArrayRef.Offset, paramOffset.outputBuffer, paramOffset.outputSize, ((ImGearPage)page).DIB.Width);
 
-	stream.d(paramOffset.outputBuffer);
+	stream.WriteBytes(paramOffset.outputBuffer);
 }
 
 // Writes a row of pixels as it is.
@@ -1194,7 +1194,7 @@ private void EncodeRawRow(ImGearRasterPage page, EndianStream stream, Conversion
 {
 	ImGearArrayRef lineArrayRef;
 
-	lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+	lineArrayRef = planesAccessor.RowFetcher(((ImGearPage)page).DIB, l, planesAccessor);
 
 	stream.Write((byte[])lineArrayRef.Content, lineArrayRef.Offset, paramOffset.outputSize);
 }
@@ -1213,7 +1213,7 @@ private void EncodeRGB24Row(ImGearRasterPage page, EndianStream stream, Conversi
 {
 	ImGearArrayRef lineArrayRef;
 
-	lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+	lineArrayRef = planesAccessor.RowFetcher(((ImGearPage)page).DIB, l, planesAccessor);
 
 	Array.Copy((byte[])lineArrayRef.Content, lineArrayRef.Offset, paramOffset.outputBuffer, 0, paramOffset.outputSize);
 
@@ -1233,7 +1233,7 @@ private void ConvertRowIn(ImGearRasterPage page, EndianStream stream, Conversion
 
 private void EncodeRle4Row(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
-	ImGearArrayRef lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+	ImGearArrayRef lineArrayRef = planesAccessor.RowFetcher(((ImGearPage)page).DIB, l, planesAccessor);
 
 	Rle4Encoder encoder = new Rle4Encoder(paramOffset.LastLineToProcess);
 	encoder.EncodeRow(stream, (byte[])lineArrayRef.Content, lineArrayRef.Offset, ((ImGearPage)page).DIB.Width, l);
@@ -1242,7 +1242,7 @@ private void EncodeRle4Row(ImGearRasterPage page, EndianStream stream, Conversio
 
 private void EncodeRle8Row(ImGearRasterPage page, EndianStream stream, ConversionResult planesAccessor, int l, RleEncoderBase paramOffset)
 {
-	ImGearArrayRef lineArrayRef = planesAccessor.a(((ImGearPage)page).DIB, l, planesAccessor);
+	ImGearArrayRef lineArrayRef = planesAccessor.RowFetcher(((ImGearPage)page).DIB, l, planesAccessor);
 
 	Rle8Encoder encoder = new Rle8Encoder(paramOffset.LastLineToProcess);
 	encoder.EncodeRow(stream, (byte[])lineArrayRef.Content, lineArrayRef.Offset, ComputeRowWidth(((ImGearPage)page).DIB.Width, 8), l);

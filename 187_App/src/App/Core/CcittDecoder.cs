@@ -51,7 +51,7 @@ namespace App.Core
 				this.currentByte = savedByte;
 				if (bytesRead != 0)
 				{
-					this.input.Seek((long)(-bytesRead), ImageGear.Core.IGSeekOrigin.Current);
+					this.input.Seek((long)(-bytesRead), ImageGear.Core.IGSeekOrigin.CURRENT);
 				}
 			}
 		}
@@ -134,7 +134,7 @@ namespace App.Core
 					case -121:
 						if (plainHuffman)
 						{
-							ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.CODA_CCITT_UNKNOWN, "Invalid G3/G4 stream.");
+							ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.INVALID_COMPRESSED_DATA, "Invalid G3/G4 stream.");
 							return;
 						}
 						// A bad code at the start of the first row, after some input has been
@@ -142,7 +142,7 @@ namespace App.Core
 						// EOL, counting 12 zeros as already seen.
 						if (position == 0 && isFirstRow && this.IsPastStart())
 						{
-							this.input.Seek(-1L, ImageGear.Core.IGSeekOrigin.Current);
+							this.input.Seek(-1L, ImageGear.Core.IGSeekOrigin.CURRENT);
 							this.bitPosition = 0;
 							this.FindEol(12);
 							run = this.DecodeWhiteRun();
@@ -156,7 +156,7 @@ namespace App.Core
 					case -120:
 						if (plainHuffman)
 						{
-							ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.CODA_CCITT_UNKNOWN, "Invalid G3/G4 stream.");
+							ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.INVALID_COMPRESSED_DATA, "Invalid G3/G4 stream.");
 							return;
 						}
 						if (position == 0 && isFirstRow)
@@ -212,12 +212,12 @@ namespace App.Core
 
 		public void DecodeG31d(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos, bool isHuffman, bool skipEOL, bool plainHuffman)
 		{
-			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
-			int[] runs = TiffCodecs.PixelConverter.b(dib.Width);
+			App.Metadata.RunLengthDib writer = (App.Metadata.RunLengthDib)dib;
+			int[] runs = App.Metadata.PixelStorage.b(dib.Width);
 			int[] invertedRuns = null;
 			if (this.invertPixels)
 			{
-				invertedRuns = TiffCodecs.PixelConverter.b(dib.Width);
+				invertedRuns = App.Metadata.PixelStorage.b(dib.Width);
 			}
 			this.InitializeStream(stream, compSize);
 			this.SkipLeadingEol(isHuffman, skipEOL);
@@ -230,11 +230,11 @@ namespace App.Core
 					if (this.invertPixels)
 					{
 						CcittDecoder.AdjustLeadingZero(runs, invertedRuns);
-						writer.a[row + yPos] = TiffCodecs.PixelConverter.b(invertedRuns);
+						writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.PackRow(invertedRuns);
 					}
 					else
 					{
-						writer.a[row + yPos] = TiffCodecs.PixelConverter.b(runs);
+						writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.PackRow(runs);
 					}
 				}
 			}
@@ -242,16 +242,16 @@ namespace App.Core
 			{
 				// Rows from one before the failing row onward are filled blank below.
 				row = global::System.Math.Max(0, row - 1);
-				ImageGear.Core.ImGearWarning.a(ImageGear.Core.ImGearErrorCodes.CODA_CCITT_STREAM, "Premature end of G3/G4 data stream.");
+				ImageGear.Core.ImGearWarning.Warning(ImageGear.Core.ImGearErrorCodes.INVALID_COMPRESSED_DATA, "Premature end of G3/G4 data stream.");
 			}
 			catch (ImageGear.Core.ImGearException ex)
 			{
 				row = global::System.Math.Max(0, row - 1);
-				ImageGear.Core.ImGearWarning.a(ex.ErrorCode, ex.Message);
+				ImageGear.Core.ImGearWarning.Warning(ex.ErrorCode, ex.Message);
 			}
 			while (row < rows)
 			{
-				writer.a[row + yPos] = TiffCodecs.PixelConverter.a(dib.Width);
+				writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.CreateBlankRow(dib.Width);
 				row++;
 			}
 		}
@@ -284,13 +284,13 @@ namespace App.Core
 
 		public void DecodeG4(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
 		{
-			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
-			int[] codingLine = TiffCodecs.PixelConverter.b(dib.Width);
-			int[] referenceLine = TiffCodecs.PixelConverter.b(dib.Width);
+			App.Metadata.RunLengthDib writer = (App.Metadata.RunLengthDib)dib;
+			int[] codingLine = App.Metadata.PixelStorage.b(dib.Width);
+			int[] referenceLine = App.Metadata.PixelStorage.b(dib.Width);
 			int[] invertedRuns = null;
 			if (this.invertPixels)
 			{
-				invertedRuns = TiffCodecs.PixelConverter.b(dib.Width);
+				invertedRuns = App.Metadata.PixelStorage.b(dib.Width);
 			}
 			// The first row refers to an imaginary line with no changes: only the count and the
 			// width sentinels.
@@ -310,35 +310,35 @@ namespace App.Core
 					if (this.invertPixels)
 					{
 						CcittDecoder.AdjustLeadingZero(codingLine, invertedRuns);
-						writer.a[row + yPos] = TiffCodecs.PixelConverter.b(invertedRuns);
+						writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.PackRow(invertedRuns);
 					}
 					else
 					{
-						writer.a[row + yPos] = TiffCodecs.PixelConverter.b(codingLine);
+						writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.PackRow(codingLine);
 					}
 				}
 			}
 			catch (global::System.IO.EndOfStreamException)
 			{
 				row = global::System.Math.Max(0, row - 1);
-				ImageGear.Core.ImGearWarning.a(ImageGear.Core.ImGearErrorCodes.CODA_CCITT_STREAM, "Premature end of G3/G4 data stream.");
+				ImageGear.Core.ImGearWarning.Warning(ImageGear.Core.ImGearErrorCodes.INVALID_COMPRESSED_DATA, "Premature end of G3/G4 data stream.");
 			}
 			catch (ImageGear.Core.ImGearException ex)
 			{
 				row = global::System.Math.Max(0, row - 1);
-				ImageGear.Core.ImGearWarning.a(ex.ErrorCode, ex.Message);
+				ImageGear.Core.ImGearWarning.Warning(ex.ErrorCode, ex.Message);
 			}
 			while (row < rows)
 			{
-				writer.a[row + yPos] = TiffCodecs.PixelConverter.a(dib.Width);
+				writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.CreateBlankRow(dib.Width);
 				row++;
 			}
 		}
 
 		public void DecodeUncompressed(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
 		{
-			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
-			int[] runs = TiffCodecs.PixelConverter.b(dib.Width);
+			App.Metadata.RunLengthDib writer = (App.Metadata.RunLengthDib)dib;
+			int[] runs = App.Metadata.PixelStorage.b(dib.Width);
 			this.InitializeStream(stream, compSize);
 			// Rounds up to a whole 32-bit word. Example: width 20 gives 32 bits, so the buffer
 			// holds 4 bytes while 3 are read per row.
@@ -366,17 +366,17 @@ namespace App.Core
 						// Each byte is inverted before conversion to runs.
 						buffer[column] = (byte)(255 ^ this.currentByte);
 					}
-					TiffCodecs.PixelConverter.a(buffer, 0, runs, dib.Width);
-					writer.a[row + yPos] = TiffCodecs.PixelConverter.b(runs);
+					App.Metadata.PixelStorage.a(buffer, 0, runs, dib.Width);
+					writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.PackRow(runs);
 				}
 			}
 		}
 
 		public void DecodeG4MMR(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
 		{
-			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
-			int[] referenceLine = TiffCodecs.PixelConverter.b(dib.Width);
-			int[] codingLine = TiffCodecs.PixelConverter.b(dib.Width);
+			App.Metadata.RunLengthDib writer = (App.Metadata.RunLengthDib)dib;
+			int[] referenceLine = App.Metadata.PixelStorage.b(dib.Width);
+			int[] codingLine = App.Metadata.PixelStorage.b(dib.Width);
 			this.InitializeStream(stream, compSize);
 			// One tag bit is consumed here, and the first row is then decoded as 1D.
 			this.SkipLeadingEol(false, true);
@@ -393,7 +393,7 @@ namespace App.Core
 			codingLine[1] = (codingLine[2] = (codingLine[3] = dib.Width));
 			this.DecodeRow1d(codingLine, dib.Width, false, false, false);
 			global::System.Array.Copy(codingLine, 0, referenceLine, 0, codingLine[0]);
-			writer.a[yPos] = TiffCodecs.PixelConverter.b(codingLine);
+			writer.RowRuns[yPos] = App.Metadata.PixelStorage.PackRow(codingLine);
 			if (this.bitPosition == 0)
 			{
 				this.ReadNextByte();
@@ -413,22 +413,22 @@ namespace App.Core
 					endOfLine = false;
 					this.DecodeRow2d(codingLine, referenceLine, dib.Width, ref endOfLine);
 					global::System.Array.Copy(codingLine, 0, referenceLine, 0, codingLine[0]);
-					writer.a[row + yPos] = TiffCodecs.PixelConverter.b(codingLine);
+					writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.PackRow(codingLine);
 				}
 			}
 			catch (global::System.IO.EndOfStreamException)
 			{
 				row = global::System.Math.Max(0, row - 1);
-				ImageGear.Core.ImGearWarning.a(ImageGear.Core.ImGearErrorCodes.CODA_CCITT_STREAM, "Premature end of G3/G4 data stream.");
+				ImageGear.Core.ImGearWarning.Warning(ImageGear.Core.ImGearErrorCodes.INVALID_COMPRESSED_DATA, "Premature end of G3/G4 data stream.");
 			}
 			catch (ImageGear.Core.ImGearException ex)
 			{
 				row = global::System.Math.Max(0, row - 1);
-				ImageGear.Core.ImGearWarning.a(ex.ErrorCode, ex.Message);
+				ImageGear.Core.ImGearWarning.Warning(ex.ErrorCode, ex.Message);
 			}
 			while (row < rows)
 			{
-				writer.a[row + yPos] = TiffCodecs.PixelConverter.a(dib.Width);
+				writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.CreateBlankRow(dib.Width);
 				row++;
 			}
 		}
@@ -459,13 +459,13 @@ namespace App.Core
 
 		public void DecodeG32d(EndianStream stream, int compSize, ImageGear.Core.ImGearDIB dib, int rows, int yPos)
 		{
-			TiffCodecs.DibRowWriter writer = (TiffCodecs.DibRowWriter)dib;
-			int[] codingLine = TiffCodecs.PixelConverter.b(dib.Width);
-			int[] referenceLine = TiffCodecs.PixelConverter.b(dib.Width);
+			App.Metadata.RunLengthDib writer = (App.Metadata.RunLengthDib)dib;
+			int[] codingLine = App.Metadata.PixelStorage.b(dib.Width);
+			int[] referenceLine = App.Metadata.PixelStorage.b(dib.Width);
 			int[] invertedRuns = null;
 			if (this.invertPixels)
 			{
-				invertedRuns = TiffCodecs.PixelConverter.b(dib.Width);
+				invertedRuns = App.Metadata.PixelStorage.b(dib.Width);
 			}
 			this.InitializeStream(stream, compSize);
 			bool twoDimensional = true;
@@ -503,27 +503,27 @@ namespace App.Core
 					if (this.invertPixels)
 					{
 						CcittDecoder.AdjustLeadingZero(codingLine, invertedRuns);
-						writer.a[row + yPos] = TiffCodecs.PixelConverter.b(invertedRuns);
+						writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.PackRow(invertedRuns);
 					}
 					else
 					{
-						writer.a[row + yPos] = TiffCodecs.PixelConverter.b(codingLine);
+						writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.PackRow(codingLine);
 					}
 				}
 			}
 			catch (global::System.IO.EndOfStreamException)
 			{
 				row = global::System.Math.Max(0, row - 1);
-				ImageGear.Core.ImGearWarning.a(ImageGear.Core.ImGearErrorCodes.CODA_CCITT_STREAM, "Premature end of G3/G4 data stream.");
+				ImageGear.Core.ImGearWarning.Warning(ImageGear.Core.ImGearErrorCodes.INVALID_COMPRESSED_DATA, "Premature end of G3/G4 data stream.");
 			}
 			catch (ImageGear.Core.ImGearException ex)
 			{
 				row = global::System.Math.Max(0, row - 1);
-				ImageGear.Core.ImGearWarning.a(ex.ErrorCode, ex.Message);
+				ImageGear.Core.ImGearWarning.Warning(ex.ErrorCode, ex.Message);
 			}
 			while (row < rows)
 			{
-				writer.a[row + yPos] = TiffCodecs.PixelConverter.a(dib.Width);
+				writer.RowRuns[row + yPos] = App.Metadata.PixelStorage.CreateBlankRow(dib.Width);
 				row++;
 			}
 		}
@@ -914,7 +914,7 @@ namespace App.Core
 						return;
 					case 15:
 					default:
-						ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.CODA_CCITT_UNKNOWN, "Invalid G3/G4 stream.");
+						ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.INVALID_COMPRESSED_DATA, "Invalid G3/G4 stream.");
 						return;
 					}
 				}

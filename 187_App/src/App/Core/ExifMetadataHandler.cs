@@ -40,9 +40,9 @@ namespace App.Core
             ImGearMetadataTree IFDNext = null;
             try
             {
-                IFDNext = this.ReadChildTree(h, ExifTree, 34665, ImGearMetadataFormats.EXIFIFDPointer);
+                IFDNext = this.ReadChildTree(h, ExifTree, 34665, ImGearMetadataFormats.EXIF);
             }
-            catch (IOException) { ImGearWarning.a(ImGearErrorCodes.CannotReadMetadata, "Can't read EXIF metadata."); }
+            catch (IOException) { ImGearWarning.Warning(ImGearErrorCodes.WRONG_METADATA_FORMAT, "Can't read EXIF metadata."); }
 
             // The Interoperability pointer lives inside the EXIF sub-IFD, not the root, so it can
             // only be followed once that sub-IFD has been read.
@@ -50,16 +50,16 @@ namespace App.Core
             {
                 try
                 {
-                    this.ReadChildTree(h, IFDNext, 40965, ImGearMetadataFormats.EXIFInteroperabilityIFDPointer);
+                    this.ReadChildTree(h, IFDNext, 40965, ImGearMetadataFormats.ImGearEXIF_InterOp);
                 }
-                catch (IOException) { ImGearWarning.a(ImGearErrorCodes.CannotReadMetadata, "Can't read EXIF Interoperability metadata."); }
+                catch (IOException) { ImGearWarning.Warning(ImGearErrorCodes.WRONG_METADATA_FORMAT, "Can't read EXIF Interoperability metadata."); }
             }
             // The GPS pointer hangs off the root IFD (ExifTree), not the EXIF sub-IFD.
             try
             {
-                this.ReadChildTree(h, ExifTree, 34853, ImGearMetadataFormats.EXIFGPSIFDPointer);
+                this.ReadChildTree(h, ExifTree, 34853, ImGearMetadataFormats.ImGearEXIF_GPS);
             }
-            catch (IOException) { ImGearWarning.a(ImGearErrorCodes.CannotReadMetadata, "Can't read EXIF GPS metadata."); }
+            catch (IOException) { ImGearWarning.Warning(ImGearErrorCodes.WRONG_METADATA_FORMAT, "Can't read EXIF GPS metadata."); }
         }
 
         /// <summary>
@@ -71,16 +71,16 @@ namespace App.Core
             TiffStart = (int)h.Position;
             TiffCodec.TiffFileReader ifdDir = new TiffCodec.TiffFileReader(TiffStart);
             ifdDir.Read(h, false);
-            if (ifdDir.cb() > 0)
+            if (ifdDir.PageCount > 0)
             {
-                ExifTree = this.ReadIfdAt(h, ifdDir.m(0), ImGearMetadataFormats.TIF);
+                ExifTree = this.ReadIfdAt(h, ifdDir.GetPageOffset(0), ImGearMetadataFormats.TIF);
                 ReadSubTrees(h);
             }
             // A second IFD in the chain is treated as the thumbnail directory. It is kept as a
             // tree, and its pixels are read only on demand.
-            if (ifdDir.cb() > 1)
+            if (ifdDir.PageCount > 1)
             {
-                ThumbnailTree = this.ReadIfdAt(h, ifdDir.m(1), ImGearMetadataFormats.TIF);
+                ThumbnailTree = this.ReadIfdAt(h, ifdDir.GetPageOffset(1), ImGearMetadataFormats.TIF);
             }
         }
 
@@ -100,8 +100,8 @@ namespace App.Core
             int currentdataoffset = (int)(h.Position - TiffStart);
             // Backs up over the four-byte next-IFD field just written by the header writer and
             // overwrites it with the real first-IFD offset.
-            h.Seek(-4, IGSeekOrigin.Current);
-            h.be(currentdataoffset); // set next IFD. this IFD only
+            h.Seek(-4, IGSeekOrigin.CURRENT);
+            h.WriteInt32(currentdataoffset); // set next IFD. this IFD only
 
             // ExifOffset starts at the first IFD's position. ExtractSubTrees then advances it past
             // each directory, so afterwards it is the end of all metadata, where the thumbnail
@@ -116,7 +116,7 @@ namespace App.Core
                 ImGearMetadataTree GPSIFDTree = null;
                 // Works on a deep copy, because ExtractSubTrees replaces subtrees with offset
                 // leaves and strips children. this.ExifTree must keep its nested form.
-                ImGearMetadataTree exifPtr = ExifMetadataHandler.CloneTree(this.ExifTree, ImGearMetadataFormats.EXIFIFDPointer, (int)ImGearMetadataFormats.TIF);
+                ImGearMetadataTree exifPtr = ExifMetadataHandler.CloneTree(this.ExifTree, ImGearMetadataFormats.EXIF, (int)ImGearMetadataFormats.TIF);
                 ExifMetadataHandler.ExtractSubTrees(exifPtr, ref ExifOffset, ref ExifTree, ref EXIFIFDTree, ref GPSIFDTree);
 
                 // Only the root IFD gets a non-zero image data size, and only when a thumbnail
@@ -146,7 +146,7 @@ namespace App.Core
                 TiffCodec thumbnailFilter = (TiffCodec)ImGearFileFormats.Filters.Get(ImGearFormats.TIF);
                 Codecs.FormatOptions thumbnailOptions = ((Codecs.ImageFormatBase)thumbnailFilter).GetOptions();
 
-                thumbnailFilter.WritePageImage(this.ThumbnailPage, h, 0, 0, ThumbnailCompression, thumbnailOptions, TiffStart, false, ImGearSaveOptions.a);
+                thumbnailFilter.WritePageImage(this.ThumbnailPage, h, 0, 0, ThumbnailCompression, thumbnailOptions, TiffStart, false, ImGearSaveOptions.Default);
             }
         }
 
@@ -213,8 +213,8 @@ namespace App.Core
         {
             int startOffset = 0;
 
-            ExifTree = ExifMetadataHandler.ReplaceSubTreeWithLeaf(exifPtr, (int)ImGearMetadataFormats.EXIFIFDPointer, ImGearMetadataFormats.TIF, 34665);
-            GPSIFDTree = ExifMetadataHandler.ReplaceSubTreeWithLeaf(exifPtr, (int)ImGearMetadataFormats.EXIFGPSIFDPointer, ImGearMetadataFormats.TIF, 34853);
+            ExifTree = ExifMetadataHandler.ReplaceSubTreeWithLeaf(exifPtr, (int)ImGearMetadataFormats.EXIF, ImGearMetadataFormats.TIF, 34665);
+            GPSIFDTree = ExifMetadataHandler.ReplaceSubTreeWithLeaf(exifPtr, (int)ImGearMetadataFormats.ImGearEXIF_GPS, ImGearMetadataFormats.TIF, 34853);
 
             ExifMetadataHandler.RemoveSubTrees(exifPtr);
             startOffset = TiffCodec.TiffIfd.CalculateSize(exifPtr);
@@ -225,7 +225,7 @@ namespace App.Core
                 ExifMetadataHandler.SetIntLeafValue(exifPtr, 34665, ExifOffset);
                 // The Interoperability subtree is taken from the EXIF sub-IFD, its parent, not
                 // from the root.
-                EXIFIFDTree = ExifMetadataHandler.ReplaceSubTreeWithLeaf(ExifTree, (int)ImGearMetadataFormats.EXIFInteroperabilityIFDPointer, ImGearMetadataFormats.EXIFIFDPointer, 40965);
+                EXIFIFDTree = ExifMetadataHandler.ReplaceSubTreeWithLeaf(ExifTree, (int)ImGearMetadataFormats.ImGearEXIF_InterOp, ImGearMetadataFormats.EXIF, 40965);
                 ExifMetadataHandler.RemoveSubTrees(ExifTree);
                 startOffset = TiffCodec.TiffIfd.CalculateSize(ExifTree);
                 ExifOffset += startOffset;
@@ -322,7 +322,7 @@ namespace App.Core
             ImGearMetadataTree tree = null;
 
             int memberAddress = memberOffset + TiffStart;
-            if (h.Seek(memberAddress, IGSeekOrigin.Begin) == memberAddress)
+            if (h.Seek(memberAddress, IGSeekOrigin.BEGIN) == memberAddress)
             {
                 TiffCodec.TiffIfd memberDir = new TiffCodec.TiffIfd(TiffStart, destFormat);
                 memberDir.Read(h);
@@ -391,7 +391,7 @@ namespace App.Core
                 result = (ImGearMetadataTree)node;
                 int nodePosition = tree.Children.IndexOf(result);
 
-                ImGearMetadataLeaf offsetNode = new ImGearMetadataLeaf(subFormat, tagId, 0, ImGearNativeDataTypes.LongInteger, false);
+                ImGearMetadataLeaf offsetNode = new ImGearMetadataLeaf(subFormat, tagId, 0, ImGearNativeDataTypes.INT32, false);
                 tree.Children[nodePosition] = offsetNode;
             }
 
@@ -414,13 +414,13 @@ namespace App.Core
         /// </summary>
         public static ImGearMetadataTree CreateExifHeader()
         {
-            ImGearMetadataTree exifPtr = new ImGearMetadataTree(ImGearMetadataFormats.EXIFIFDPointer, (int)ImGearMetadataFormats.EXIFIFDPointer);
+            ImGearMetadataTree exifPtr = new ImGearMetadataTree(ImGearMetadataFormats.EXIF, (int)ImGearMetadataFormats.EXIF);
 
             byte[] exifVer = new byte[4] { (byte)'0', (byte)'2', (byte)'2', (byte)'0' };
-            exifPtr.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.EXIFIFDPointer, (int)ImGearEXIFTagIDs.ExifVersion, exifVer, ImGearNativeDataTypes.Undefined, true));
+            exifPtr.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.EXIF, (int)ImGearEXIFTagIDs.ExifVersion, exifVer, ImGearNativeDataTypes.RAW_DATA, true));
 
             byte[] flashPixVer = new byte[4] { (byte)'0', (byte)'1', (byte)'0', (byte)'0' };
-            exifPtr.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.EXIFIFDPointer, (int)ImGearEXIFTagIDs.FlashpixVersion, flashPixVer, ImGearNativeDataTypes.Undefined, true));
+            exifPtr.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.EXIF, (int)ImGearEXIFTagIDs.FlashpixVersion, flashPixVer, ImGearNativeDataTypes.RAW_DATA, true));
 
             return exifPtr;
         }
@@ -433,13 +433,13 @@ namespace App.Core
         {
             ImGearMetadataTree tiffTree = new ImGearMetadataTree(ImGearMetadataFormats.TIF, (int)ImGearMetadataFormats.TIF);
             ImGearTIFTagIDs[] copiableTags = new ImGearTIFTagIDs[] {
-            ImGearTIFTagIDs.DateTime,
-            ImGearTIFTagIDs.ImageDescription,
-            ImGearTIFTagIDs.EquipMake,
-            ImGearTIFTagIDs.EquipModel,
-            ImGearTIFTagIDs.Software,
-            ImGearTIFTagIDs.Artist,
-            ImGearTIFTagIDs.Copyright
+            ImGearTIFTagIDs.DATE_TIME,
+            ImGearTIFTagIDs.DESCRIPTION,
+            ImGearTIFTagIDs.MAKE,
+            ImGearTIFTagIDs.MODEL,
+            ImGearTIFTagIDs.SOFTWARE,
+            ImGearTIFTagIDs.ARTIST,
+            ImGearTIFTagIDs.COPYRIGHT
         };
 
             ImGearMetadataLeaf node;
@@ -461,7 +461,7 @@ namespace App.Core
                 tiffTree.Children.AddOrdered(entryPtr.Clone());
             }
 
-            entryPtr = (ImGearMetadataTree)metadataEntries.Children.LookUp(ImGearEXIFGPSTagIDs.EXIFGPSIFDPointer);
+            entryPtr = (ImGearMetadataTree)metadataEntries.Children.LookUp(ImGearTIFTagIDs.GPSINFOIFDPOINTER);
             if (entryPtr != null)
             {
                 tiffTree.Children.AddOrdered(entryPtr.Clone());
@@ -511,14 +511,14 @@ namespace App.Core
                 // simply got the packet
                 mt = (Metadata.Child as ImGearMetadataTree);
             }
-            else if (Metadata.Child.Format == ImGearMetadataFormats.JPEG)
+            else if (Metadata.Child.Format == ImGearMetadataFormats.JPG)
             {
                 // if adding or updating EXIF packet under App1 marker - it's there
                 ImGearMetadataTree APP1Packet = JpegFormat.a(Metadata.Child as ImGearMetadataTree);
                 if (APP1Packet != null)
                     mt = APP1Packet.Children.LookUp((ImGearTIFTagIDs)ImGearMetadataFormats.TIF) as ImGearMetadataTree;
             }
-            else if (Metadata.Child.Format == ImGearMetadataFormats.FlashPix)
+            else if (Metadata.Child.Format == ImGearMetadataFormats.ImGearEXIF_FPXR)
             {
                 Enum[] DDat = new Enum[] { (ImGearTIFTagIDs)ImGearMetadataFormats.TIF };
                 mt = (Metadata.a(DDat) as ImGearMetadataTree);
@@ -533,7 +533,7 @@ namespace App.Core
         internal static void SetExifTree(ImGearMetadataHead Metadata, ImGearMetadataTree TIFFPacket)
         {
             if (Metadata.Child == null)
-                ImGearException.ThrowError(ImGearErrorCodes.NoMetadata, "This page does not have metadata.");
+                ImGearException.ThrowError(ImGearErrorCodes.WRONG_METADATA_FORMAT, "This page does not have metadata.");
 
             ImGearMetadataTree DataHolder = (ImGearMetadataTree)Metadata.Child;
             switch (Metadata.Child.Format)
@@ -541,7 +541,7 @@ namespace App.Core
                 case ImGearMetadataFormats.TIF:
                     Metadata.Child = TIFFPacket;
                     break;
-                case ImGearMetadataFormats.JPEG:
+                case ImGearMetadataFormats.JPG:
                     // Any existing APP1 packet is dropped first, so the result never holds two
                     // EXIF segments.
                     ImGearMetadataTree APP1Packet = JpegFormat.a(DataHolder);
@@ -552,14 +552,14 @@ namespace App.Core
                     {
                         // 0xFFE1 is the APP1 marker. The segment carries the "Exif" identifier
                         // followed by two zero bytes, then the TIFF packet.
-                        ImGearMetadataTree TIFFSegment = new ImGearMetadataTree(ImGearMetadataFormats.JPEG, 0xFFE1);
+                        ImGearMetadataTree TIFFSegment = new ImGearMetadataTree(ImGearMetadataFormats.JPG, 0xFFE1);
                         DataHolder.Children.AddOrdered(TIFFSegment);
-                        ImGearMetadataLeaf TIFFHeader = new ImGearMetadataLeaf(ImGearMetadataFormats.JPEG, 380, "Exif" + (char)0 + (char)0, ImGearNativeDataTypes.Byte, true);
+                        ImGearMetadataLeaf TIFFHeader = new ImGearMetadataLeaf(ImGearMetadataFormats.JPG, 380, "Exif" + (char)0 + (char)0, ImGearNativeDataTypes.UINT8, true);
                         TIFFSegment.Children.Add(TIFFHeader);
                         TIFFSegment.Children.Add(TIFFPacket);
                     }
                     break;
-                case ImGearMetadataFormats.FlashPix:
+                case ImGearMetadataFormats.ImGearEXIF_FPXR:
                     DataHolder.Children.Remove((int)ImGearMetadataFormats.TIF);
                     if (TIFFPacket != null)
                     {
@@ -583,15 +583,15 @@ namespace App.Core
             if (OuterTree.Format == ImGearMetadataFormats.TIF)
                 // TIFF tree in outer tree - return true if there are EXIF or GPS trees
                 return ((OuterTree.Children.LookUp(ImGearEXIFTagIDs.EXIFIFDPointer) != null)
-                    || (OuterTree.Children.LookUp(ImGearEXIFGPSTagIDs.EXIFGPSIFDPointer) != null));
-            else if (OuterTree.Format == ImGearMetadataFormats.FlashPix)
+                    || (OuterTree.Children.LookUp(ImGearTIFTagIDs.GPSINFOIFDPOINTER) != null));
+            else if (OuterTree.Format == ImGearMetadataFormats.ImGearEXIF_FPXR)
             {
                 // TIFF tree in outer tree - return true if there are EXIF or GPS trees
                 ImGearMetadataTree InnerTree = OuterTree.Children.LookUp(ImGearMetadataFormats.TIF) as ImGearMetadataTree;
                 if (InnerTree != null)
                 {
                     return ((InnerTree.Children.LookUp(ImGearEXIFTagIDs.EXIFIFDPointer) != null)
-                        || (InnerTree.Children.LookUp(ImGearEXIFGPSTagIDs.EXIFGPSIFDPointer) != null));
+                        || (InnerTree.Children.LookUp(ImGearTIFTagIDs.GPSINFOIFDPOINTER) != null));
                 }
             }
             else
@@ -611,7 +611,7 @@ namespace App.Core
             ImGearMetadataTree NodeTree = (Metadata.Child as ImGearMetadataTree);
             if (NodeTree.Format == ImGearMetadataFormats.TIF)
                 return true;
-            else if (NodeTree.Format == ImGearMetadataFormats.FlashPix)
+            else if (NodeTree.Format == ImGearMetadataFormats.ImGearEXIF_FPXR)
             {
                 ImGearMetadataTree TiffTree = NodeTree.Children.LookUp(ImGearMetadataFormats.TIF) as ImGearMetadataTree;
                 return (TiffTree != null);
@@ -636,10 +636,10 @@ namespace App.Core
 
             if (ParentMetadataTree.Format == ImGearMetadataFormats.TIF)
             {
-                ParentMetadataTree.Children.Remove((int)ImGearMetadataFormats.EXIFIFDPointer);
-                ParentMetadataTree.Children.Remove((int)ImGearMetadataFormats.EXIFGPSIFDPointer);
+                ParentMetadataTree.Children.Remove((int)ImGearMetadataFormats.EXIF);
+                ParentMetadataTree.Children.Remove((int)ImGearMetadataFormats.ImGearEXIF_GPS);
             }
-            else if (ParentMetadataTree.Format == ImGearMetadataFormats.JPEG)
+            else if (ParentMetadataTree.Format == ImGearMetadataFormats.JPG)
             {
                 foreach (ImGearMetadataNode entry in ParentMetadataTree.Children)
                 {

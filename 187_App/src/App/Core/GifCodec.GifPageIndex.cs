@@ -19,7 +19,7 @@ namespace App.Core
             public void ReadStructure(EndianStream stream)
             {
                 fileHeader = ReadHeader(stream);
-                base.FrameOffsetIndices = this.ReadFrameOffsets(stream);
+                base.pageOffsets = this.ReadFrameOffsets(stream);
             }
 
             /// <summary>
@@ -68,7 +68,7 @@ namespace App.Core
                             case 0xFF:      // Application extension
                                 break;
                             default:
-                                ImGearException.ThrowError(ImGearErrorCodes.GenericReadingError, "Invalid block label.", BlockLabel);
+                                ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS, "Invalid block label.", BlockLabel);
                                 break;
                         }
                         SkipExtension(stream, BlockLabel);

@@ -24,7 +24,7 @@ namespace App.Core
 		public override bool CanBeDetected(EndianStream stream)
 		{
             bool	retVal = false;
-            stream.SetByteOrder(IGByteOrder.SYSTEM_DEFAULT);
+            stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			if (stream.CheckLength(6)) 
 			{
 				byte[] header = stream.ReadBytes(6);
@@ -51,11 +51,11 @@ namespace App.Core
 		/// </summary>
 		public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
 		{
-            stream.SetByteOrder(IGByteOrder.SYSTEM_DEFAULT);
+            stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			long startPos = stream.Position;
 			GifPageIndex fileDesc = new GifPageIndex();
             fileDesc.ReadStructure(stream);
-            int pages = fileDesc.GetFrameCount();
+            int pages = fileDesc.PageCount;
 			stream.Seek(startPos, IGSeekOrigin.BEGIN);
             return pages;
 		}
@@ -84,19 +84,19 @@ namespace App.Core
 			res.Units			= ImGearResolutionUnits.CENTIMETERS;
 			res.XNumerator		= res.YNumerator	= 0;
 			res.XDenominator	= res.YDenominator	= 1;
-			if (THeader.GetColorTable() != null && THeader.HasTransparedColor) 
+			if (THeader.Palette != null && THeader.HasTransparedColor) 
 			{
 				// The transparency index comes from the file and can point past the end of the
 				// palette, so it is only used when it falls inside the table.
-				if (THeader.ctrlExt.ColorIndex < THeader.GetColorTable().Length) 
+				if (THeader.ctrlExt.ColorIndex < THeader.Palette.Length) 
 				{
-                    page.Transparency = new ImGearTransparency(THeader.GetColorTable()[THeader.ctrlExt.ColorIndex].Red,
-                        THeader.GetColorTable()[THeader.ctrlExt.ColorIndex].Green,
-                        THeader.GetColorTable()[THeader.ctrlExt.ColorIndex].Blue);
+                    page.Transparency = new ImGearTransparency(THeader.Palette[THeader.ctrlExt.ColorIndex].Red,
+                        THeader.Palette[THeader.ctrlExt.ColorIndex].Green,
+                        THeader.Palette[THeader.ctrlExt.ColorIndex].Blue);
 				};
 			}
             page.DIB.ImageResolution	= res;
-            page.Metadata.Child			= THeader.GetMetadata();
+            page.Metadata.Child			= THeader.Metadata;
 			return page;
 		}
 
@@ -108,13 +108,13 @@ namespace App.Core
         public override Codecs.FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, 
             bool readMetaData, Codecs.FormatOptions frmtOptions)
 		{
-            stream.SetByteOrder(IGByteOrder.SYSTEM_DEFAULT);
+            stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			stream.Seek(0, IGSeekOrigin.BEGIN);
 			GifHeader Header = ReadHeader(stream);
             GifFormatOptions tOpts = (GifFormatOptions) frmtOptions;
 			if (readMetaData)
             {
-                Header.SetMetadata(new ImGearMetadataTree(ImGearMetadataFormats.GIF, 5));
+                Header.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearGIF, 5);
             }
 			Header.hasCtrlExt = false;
             ArrayList items = new ArrayList();
@@ -155,12 +155,12 @@ namespace App.Core
                         default:
                             // A label outside the four known extensions stops the read, because
                             // the layout of an unknown block cannot be skipped here.
-                            ImGearException.ThrowError(ImGearErrorCodes.GenericReadingError, "Invalid block label.", BlockLabel);
+                            ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS, "Invalid block label.", BlockLabel);
                             break;
                     }
 					if (frameNumb == pageNum) 
 					{
-                        ReadExtension(stream, Header.GetMetadata(), items, BlockLabel, readMetaData);
+                        ReadExtension(stream, Header.Metadata, items, BlockLabel, readMetaData);
 					}
 					else 
 					{
@@ -168,20 +168,20 @@ namespace App.Core
 					};
 				}
 				else
-					ImGearException.ThrowError(ImGearErrorCodes.GenericReadingError, "Invalid block identifier.", imgBlockID);
+					ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS, "Invalid block identifier.", imgBlockID);
 			}
 			// At this point the stream sits just after the ',' of the wanted frame.
 			ReadImageDescriptor(stream, Header);
 			if (readMetaData)
 			{
-                Header.AddImageMetadata(Header.GetMetadata());
+                Header.AddImageMetadata(Header.Metadata);
                 // A local palette is stored as its own leaf only when the local-table flag (bit 7)
                 // is set.
                 if ((Header.dispDesc.Packed & 0x80) == 0x80 && Header.dispDesc.RGB != null)
                 {
-                    Header.GetMetadata().Children.Add(
-                        new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 64,
-                            Header.dispDesc.RGB, ImGearNativeDataTypes.BINARY, true));
+                    Header.Metadata.Children.Add(
+                        new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 64,
+                            Header.dispDesc.RGB, ImGearNativeDataTypes.RAW_DATA, true));
                 }
 			}
             byte[] psPalette = null;
@@ -233,15 +233,15 @@ namespace App.Core
                 // The table always has 2^bpp entries. If the source palette is shorter, for
                 // example the 2-color default used with bpp 1, the remaining entries keep their
                 // default value.
-                int colorCount = RasterMath.GetColorCount(Header.bpp);
-                Header.SetColorTable(new ImGearRGBQuad[colorCount]);
+                int colorCount = PaletteHelper.GetEntryCount(Header.bpp);
+                Header.Palette = new ImGearRGBQuad[colorCount];
                 int available = Math.Min(colorCount, psPalette.Length / 3);
                 for (int i = 0; i < available; i++)
                 {
                     int pos = i * 3;
-                    Header.GetColorTable()[i].Red = psPalette[pos];
-                    Header.GetColorTable()[i].Green = psPalette[pos + 1];
-                    Header.GetColorTable()[i].Blue = psPalette[pos + 2];
+                    Header.Palette[i].Red = psPalette[pos];
+                    Header.Palette[i].Green = psPalette[pos + 1];
+                    Header.Palette[i].Blue = psPalette[pos + 2];
                 }
             }
 
@@ -258,7 +258,7 @@ namespace App.Core
 			int		bpp			= stream.ReadByte();
 			LzwDecoder	dec			= new LzwDecoder(bpp, true);
 
-            EndianStream wholeData = EndianStream.Create();
+            EndianStream wholeData = EndianStream.CreateTempStream();
 			byte nbytes = stream.ReadByte();
 
 			// Sub-blocks are joined into one buffer until a zero-length block is met, so the LZW
@@ -278,7 +278,7 @@ namespace App.Core
             bool iter = (THeader.dispDesc.Packed & 0x40) == 0x40;
 			int rasterWidth		= RowBytes(pGearDIB.Width,1);
 			byte[]	rasterBits	= new byte[ rasterWidth ];
-			int[] shifted	= PixelConverter.CreateIntRow(pGearDIB.Width);
+			int[] shifted	= PixelStorage.CreateIntRow(pGearDIB.Width);
 			
 			// pitch starts at -8 so that the first += step lands on row 0.
 			int pass = 0;  int pitch = -8; int step = 8; 
@@ -306,10 +306,10 @@ namespace App.Core
                 }
 				if (pGearDIB.BitDepth == 1) 
 				{
-                    DibRowWriter bitDIB = (DibRowWriter) page.DIB;
-                    PixelConverter.PackBits(tempImage, offset, rasterBits, rasterWidth, pGearDIB.Width);
-                    PixelConverter.UnpackBits(rasterBits, 0, shifted, pGearDIB.Width);
-					bitDIB.Rasters[pitch] = PixelConverter.ToRaster(shifted);
+                    RunLengthDib bitDIB = (RunLengthDib) page.DIB;
+                    PixelStorage.PackBits(tempImage, offset, rasterBits, rasterWidth, pGearDIB.Width);
+                    PixelStorage.a(rasterBits, 0, shifted, pGearDIB.Width);
+					bitDIB.Rasters[pitch] = PixelStorage.ToRaster(shifted);
 				} 
 				else 
 				{					
@@ -324,19 +324,19 @@ namespace App.Core
                     }
 					else
 					{
-                        ImGearWarning.Report(ImGearErrorCodes.BlockSizeMismatch, "Premature end of GIF data stream.");
+                        ImGearWarning.Warning(ImGearErrorCodes.INVALID_COMPRESSED_DATA, "Premature end of GIF data stream.");
 						break;
 					}
 				};
 			}
 
 			// Decode Metadata
-			if (THeader.GetMetadata() != null)
+			if (THeader.Metadata != null)
 			{
                 ArrayList metaItems = new ArrayList();
 				// Extensions that follow this frame's pixel data are gathered under tag 4095.
 				// CreatePageData routes that tag into RasterExtensions.
-				ImGearMetadataTree metaTree = new ImGearMetadataTree(ImGearMetadataFormats.GIF, 4095);
+				ImGearMetadataTree metaTree = new ImGearMetadataTree(ImGearMetadataFormats.ImGearGIF, 4095);
                 try
                 {
                     for (; ; )
@@ -357,7 +357,7 @@ namespace App.Core
                                 case 0xFF:      // Application extension
                                     break;
                                 default:
-                                    ImGearException.ThrowError(ImGearErrorCodes.GenericReadingError, "Invalid block label.", BlockLabel);
+                                    ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS, "Invalid block label.", BlockLabel);
                                     break;
                             }
                             ReadExtension(stream, metaTree, metaItems, BlockLabel, true);
@@ -367,11 +367,11 @@ namespace App.Core
                 }
                 catch (System.IO.EndOfStreamException)
                 {
-                    ImGearWarning.Report(ImGearErrorCodes.GenericReadingError, "Unexpected end of file while reading GIF metadata.");
+                    ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "Unexpected end of file while reading GIF metadata.");
                 }
                 if (metaTree.Children.Count > 0)
                 {
-                    THeader.GetMetadata().Children.Add(metaTree);
+                    THeader.Metadata.Children.Add(metaTree);
                 }
 			}
 		}
@@ -386,8 +386,8 @@ namespace App.Core
             GifHeader outHeader = new GifHeader();
             outHeader.header = stream.ReadBytes(3);
             outHeader.version = stream.ReadBytes(3);
-            outHeader.desc.Width = (ushort)stream.ReadUInt16();
-            outHeader.desc.Height = (ushort)stream.ReadUInt16();
+            outHeader.desc.Width = (ushort)stream.ReadInt16();
+            outHeader.desc.Height = (ushort)stream.ReadInt16();
             outHeader.desc.Packed = stream.ReadByte();
             outHeader.desc.BgrColor = stream.ReadByte();
             outHeader.desc.AspectRatio = stream.ReadByte();
@@ -397,7 +397,7 @@ namespace App.Core
             {
                 if (outHeader.bpp == 0)
                 {
-                    ImGearException.ThrowError(ImGearErrorCodes.InvalidBitDepth, "Invalid bit depth.", outHeader.bpp);
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_BITCOUNT_FOR_FORMAT, "Invalid bit depth.", outHeader.bpp);
                 }
                 Int32 color_count = 3 * (1 << outHeader.bpp);
                 outHeader.desc.RGB = stream.ReadBytes(color_count);
@@ -441,7 +441,7 @@ namespace App.Core
 				}
 				catch (EndOfStreamException)
 				{
-                    ImGearWarning.Report(ImGearErrorCodes.BlockSizeMismatch,
+                    ImGearWarning.Warning(ImGearErrorCodes.INVALID_COMPRESSED_DATA,
                                              "Premature end of GIF data stream.");
                     throw;
 				}
@@ -529,34 +529,34 @@ namespace App.Core
             // Skips the block size byte, which is always 4 in this layout.
             stream.ReadByte();
             ext.Packed = stream.ReadByte();
-            ext.DelayTime = (ushort)stream.ReadUInt16();
+            ext.DelayTime = (ushort)stream.ReadInt16();
             ext.ColorIndex = stream.ReadByte();
             byte terminator = stream.ReadByte();
             if (terminator != 0)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.GenericReadingError);
+                ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS);
             }
             if (readMetaData)
             {
-                ImGearMetadataTree ctrlTree = new ImGearMetadataTree(ImGearMetadataFormats.GIF, 249);
+                ImGearMetadataTree ctrlTree = new ImGearMetadataTree(ImGearMetadataFormats.ImGearGIF, 249);
                 tree.Children.Add(ctrlTree);
-                ImGearMetadataTree packedTree = new ImGearMetadataTree(ImGearMetadataFormats.GIF, 3985);
+                ImGearMetadataTree packedTree = new ImGearMetadataTree(ImGearMetadataFormats.ImGearGIF, 3985);
                 ctrlTree.Children.Add(packedTree);
                 // Disposal method is bits 2..4 of Packed, bit 1 is user input, and bit 0 is the
                 // transparent-color flag.
                 byte disposal = (byte) ((ext.Packed >> 2) & 7);
-                packedTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 3986,
-                    disposal, ImGearNativeDataTypes.UNSIGNED_CHAR, false));
+                packedTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 3986,
+                    disposal, ImGearNativeDataTypes.UINT8, false));
                 bool flag = (ext.Packed & 2) == 2;
-                packedTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 3987,
-                    flag, ImGearNativeDataTypes.BOOLEAN, false));
+                packedTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 3987,
+                    flag, ImGearNativeDataTypes.BOOL, false));
                 flag = (ext.Packed & 1) == 1;
-                packedTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 3988,
-                    flag, ImGearNativeDataTypes.BOOLEAN, false));
-                ctrlTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 3989,
-                    ext.DelayTime, ImGearNativeDataTypes.UNSIGNED_SHORT, false));
-                ctrlTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 3990,
-                    ext.ColorIndex, ImGearNativeDataTypes.UNSIGNED_CHAR, false));
+                packedTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 3988,
+                    flag, ImGearNativeDataTypes.BOOL, false));
+                ctrlTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 3989,
+                    ext.DelayTime, ImGearNativeDataTypes.UINT16, false));
+                ctrlTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 3990,
+                    ext.ColorIndex, ImGearNativeDataTypes.UINT8, false));
             }
             return ext;
         }
@@ -566,10 +566,10 @@ namespace App.Core
             AT_GIF_TEXT_EXT ext = new AT_GIF_TEXT_EXT();
             // Skips the block size byte, which is 12 in this layout.
             stream.ReadByte();
-            ext.TextGridLeft = (ushort)stream.ReadUInt16();
-            ext.TextGridTop = (ushort)stream.ReadUInt16();
-            ext.TextGridWidth = (ushort)stream.ReadUInt16();
-            ext.TextGridHeight = (ushort)stream.ReadUInt16();
+            ext.TextGridLeft = (ushort)stream.ReadInt16();
+            ext.TextGridTop = (ushort)stream.ReadInt16();
+            ext.TextGridWidth = (ushort)stream.ReadInt16();
+            ext.TextGridHeight = (ushort)stream.ReadInt16();
             ext.CellWidth = stream.ReadByte();
             ext.CellHeight = stream.ReadByte();
             ext.TextFgColorIndex = stream.ReadByte();
@@ -577,26 +577,26 @@ namespace App.Core
             ext.Data = ReadSubBlocks(stream);
             if (readMetaData)
             {
-                ImGearMetadataTree textTree = new ImGearMetadataTree(ImGearMetadataFormats.GIF, 1);
+                ImGearMetadataTree textTree = new ImGearMetadataTree(ImGearMetadataFormats.ImGearGIF, 1);
                 tree.Children.Add(textTree);
-                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 17,
-                    ext.TextGridLeft, ImGearNativeDataTypes.UNSIGNED_SHORT, false));
-                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 18,
-                    ext.TextGridTop, ImGearNativeDataTypes.UNSIGNED_SHORT, false));
-                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 19,
-                    ext.TextGridWidth, ImGearNativeDataTypes.UNSIGNED_SHORT, false));
-                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 20,
-                    ext.TextGridHeight, ImGearNativeDataTypes.UNSIGNED_SHORT, false));
-                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 21,
-                    ext.CellWidth, ImGearNativeDataTypes.UNSIGNED_CHAR, false));
-                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 22,
-                    ext.CellHeight, ImGearNativeDataTypes.UNSIGNED_CHAR, false));
-                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 23,
-                    ext.TextFgColorIndex, ImGearNativeDataTypes.UNSIGNED_CHAR, false));
-                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 24,
-                    ext.TextBgColorIndex, ImGearNativeDataTypes.UNSIGNED_CHAR, false));
-                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 25,
-                    PsdStringCodec.BytesToString(ext.Data.Length, ext.Data, 0), ImGearNativeDataTypes.STRING, false));
+                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 17,
+                    ext.TextGridLeft, ImGearNativeDataTypes.UINT16, false));
+                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 18,
+                    ext.TextGridTop, ImGearNativeDataTypes.UINT16, false));
+                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 19,
+                    ext.TextGridWidth, ImGearNativeDataTypes.UINT16, false));
+                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 20,
+                    ext.TextGridHeight, ImGearNativeDataTypes.UINT16, false));
+                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 21,
+                    ext.CellWidth, ImGearNativeDataTypes.UINT8, false));
+                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 22,
+                    ext.CellHeight, ImGearNativeDataTypes.UINT8, false));
+                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 23,
+                    ext.TextFgColorIndex, ImGearNativeDataTypes.UINT8, false));
+                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 24,
+                    ext.TextBgColorIndex, ImGearNativeDataTypes.UINT8, false));
+                textTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 25,
+                    TextCodec.GetDefaultString(ext.Data.Length, ext.Data, 0), ImGearNativeDataTypes.STRING, false));
             }
             return ext;
         }
@@ -607,8 +607,8 @@ namespace App.Core
             ext.Data = ReadSubBlocks(stream);
             if (readMetaData)
             {
-                tree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 254,
-                    PsdStringCodec.BytesToString(ext.Data.Length, ext.Data, 0), ImGearNativeDataTypes.STRING, false));
+                tree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 254,
+                    TextCodec.GetDefaultString(ext.Data.Length, ext.Data, 0), ImGearNativeDataTypes.STRING, false));
             }
             return ext;
         }
@@ -621,21 +621,21 @@ namespace App.Core
             // authentication code, so a length under 8 is rejected.
             if (Len < 8)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.GenericReadingError, "Invalid block size.", Len);
+                ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS, "Invalid block size.", Len);
             }
             ext.Identifier = stream.ReadBytes(8);
             ext.AuthentCode = stream.ReadBytes(Len - 8);
             ext.Data = ReadSubBlocks(stream);
             if (readMetaData)
             {
-                ImGearMetadataTree applTree = new ImGearMetadataTree(ImGearMetadataFormats.GIF, 255);
+                ImGearMetadataTree applTree = new ImGearMetadataTree(ImGearMetadataFormats.ImGearGIF, 255);
                 tree.Children.Add(applTree);
-                applTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 4081,
-                    PsdStringCodec.BytesToString(ext.Identifier.Length, ext.Identifier, 0), ImGearNativeDataTypes.STRING, false));
-                applTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 4082,
-                    ext.AuthentCode, ImGearNativeDataTypes.UNSIGNED_CHAR, false));
-                applTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.GIF, 4083,
-                    ext.Data, ImGearNativeDataTypes.BINARY, false));
+                applTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 4081,
+                    TextCodec.GetDefaultString(ext.Identifier.Length, ext.Identifier, 0), ImGearNativeDataTypes.STRING, false));
+                applTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 4082,
+                    ext.AuthentCode, ImGearNativeDataTypes.UINT8, false));
+                applTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearGIF, 4083,
+                    ext.Data, ImGearNativeDataTypes.RAW_DATA, false));
             }
             return ext;
         }
@@ -643,7 +643,7 @@ namespace App.Core
         private byte[] ReadSubBlocks(EndianStream stream)
         {
             byte[] retVal = null;
-            EndianStream tempStream = EndianStream.Create();
+            EndianStream tempStream = EndianStream.CreateTempStream();
             byte blockSize = 0;
             // Sub-block payloads are joined until a zero-length terminator. If there are no
             // sub-blocks the result is an empty array.
@@ -660,10 +660,10 @@ namespace App.Core
 
 		private void ReadImageDescriptor(EndianStream stream, GifHeader gifHeader)
 		{
-            gifHeader.dispDesc.Left = (UInt16)stream.ReadUInt16();
-            gifHeader.dispDesc.Top = (UInt16)stream.ReadUInt16();
-            gifHeader.dispDesc.Width = (UInt16)stream.ReadUInt16();
-            gifHeader.dispDesc.Height = (UInt16)stream.ReadUInt16();
+            gifHeader.dispDesc.Left = (UInt16)stream.ReadInt16();
+            gifHeader.dispDesc.Top = (UInt16)stream.ReadInt16();
+            gifHeader.dispDesc.Width = (UInt16)stream.ReadInt16();
+            gifHeader.dispDesc.Height = (UInt16)stream.ReadInt16();
             gifHeader.dispDesc.Packed = stream.ReadByte();
             if ((gifHeader.dispDesc.Packed & 0x80) == 0x80)
             {
@@ -672,7 +672,7 @@ namespace App.Core
                 gifHeader.bpp = (byte)((gifHeader.dispDesc.Packed & 7) + 1);
                 if (gifHeader.bpp == 0)
                 {
-                    ImGearException.ThrowError(ImGearErrorCodes.InvalidBitDepth, "Invalid bit depth.", gifHeader.bpp);
+                    ImGearException.ThrowError(ImGearErrorCodes.INVALID_BITCOUNT_FOR_FORMAT, "Invalid bit depth.", gifHeader.bpp);
                 }
                 int color_count = 3 * (1 << gifHeader.bpp);
                 gifHeader.dispDesc.RGB = stream.ReadBytes(color_count);
@@ -683,7 +683,7 @@ namespace App.Core
         {
             GifPageIndex init = new GifPageIndex();
             init.ReadStructure(stream);
-            return init.GetFrameCount();
+            return init.PageCount;
         }
 
         /// <summary>
@@ -692,7 +692,7 @@ namespace App.Core
         public override Codecs.PageCollectionBase DecodeDocumentHeader(EndianStream stream, 
             bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
-            stream.SetByteOrder(IGByteOrder.SYSTEM_DEFAULT);
+            stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
             long startPos = stream.Position;
             GifPageIndex init = new GifPageIndex();
             init.ReadStructure(stream);
@@ -713,11 +713,11 @@ namespace App.Core
             if (root != null && root is ImGearMetadataTree)
             {
                 ImGearMetadataTree tree = (ImGearMetadataTree) root;
-                if (tree.Format == ImGearMetadataFormats.GIF && tree.Tag == 5)
+                if (tree.Format == ImGearMetadataFormats.ImGearGIF && tree.Tag == 5)
                 {
                     foreach (ImGearMetadataNode node in tree.Children)
                     {
-                        if (node.Format != ImGearMetadataFormats.GIF)
+                        if (node.Format != ImGearMetadataFormats.ImGearGIF)
                         {
                             break;
                         }
@@ -731,7 +731,7 @@ namespace App.Core
                             if (leaf.Tag == 254)
                             {
                                 AT_GIF_COMM_EXT comment = new AT_GIF_COMM_EXT();
-                                comment.Data = PsdStringCodec.StringToBytes((string) leaf.Data);
+                                comment.Data = TextCodec.GetDefaultBytes((string) leaf.Data);
                                 pageData.Extensions.Add(comment);
                             }
                         }
@@ -888,7 +888,7 @@ namespace App.Core
                             ext.TextBgColorIndex = (byte) leaf.Data;
                             break;
                         case 25:
-                            ext.Data = PsdStringCodec.StringToBytes((string) leaf.Data);
+                            ext.Data = TextCodec.GetDefaultBytes((string) leaf.Data);
                             break;
                     }
                 }
@@ -911,7 +911,7 @@ namespace App.Core
                     switch (leaf.Tag)
                     {
                         case 4081:
-                            ext.Identifier = PsdStringCodec.StringToBytes((string) leaf.Data);
+                            ext.Identifier = TextCodec.GetDefaultBytes((string) leaf.Data);
                             break;
                         case 4082:
                             // Arrays are cloned so that later writes cannot change the metadata
@@ -933,9 +933,9 @@ namespace App.Core
             stream.WriteBytes(gifHeader.version);
             stream.WriteUInt16(gifHeader.desc.Width);
             stream.WriteUInt16(gifHeader.desc.Height);
-            stream.WriteByte(gifHeader.desc.Packed);
-            stream.WriteByte(gifHeader.desc.BgrColor);
-            stream.WriteByte(gifHeader.desc.AspectRatio);
+            stream.WriteByteValue(gifHeader.desc.Packed);
+            stream.WriteByteValue(gifHeader.desc.BgrColor);
+            stream.WriteByteValue(gifHeader.desc.AspectRatio);
             // The global palette is written only when both the flag and the data are present.
             if ((gifHeader.desc.Packed & 0x80) == 0x80 && gifHeader.desc.RGB != null)
             {
@@ -968,12 +968,12 @@ namespace App.Core
 
         private void WriteImageDescriptor(EndianStream stream, GIF_IMAGE_DESC imageDesc)
         {
-            stream.WriteByte((byte) ',');
+            stream.WriteByteValue((byte) ',');
             stream.WriteUInt16(imageDesc.Left);
             stream.WriteUInt16(imageDesc.Top);
             stream.WriteUInt16(imageDesc.Width);
             stream.WriteUInt16(imageDesc.Height);
-            stream.WriteByte(imageDesc.Packed);
+            stream.WriteByteValue(imageDesc.Packed);
             if ((imageDesc.Packed & 0x80) == 0x80 && imageDesc.RGB != null)
             {
                 stream.WriteBytes(imageDesc.RGB);
@@ -982,46 +982,46 @@ namespace App.Core
 
         private void WriteExtension(EndianStream stream, GifGraphicControlExtension ext)
         {
-            stream.WriteByte((byte) '!');
-            stream.WriteByte(0xF9);
+            stream.WriteByteValue((byte) '!');
+            stream.WriteByteValue(0xF9);
             // Writes block size 4, then Packed, DelayTime, ColorIndex and the block terminator.
-            stream.WriteByte(4);
-            stream.WriteByte(ext.Packed);
+            stream.WriteByteValue(4);
+            stream.WriteByteValue(ext.Packed);
             stream.WriteUInt16(ext.DelayTime);
-            stream.WriteByte(ext.ColorIndex);
-            stream.WriteByte(0);
+            stream.WriteByteValue(ext.ColorIndex);
+            stream.WriteByteValue(0);
         }
 
         private void WriteExtension(EndianStream stream, AT_GIF_TEXT_EXT ext)
         {
-            stream.WriteByte((byte) '!');
-            stream.WriteByte(0x01);
-            stream.WriteByte(12);
+            stream.WriteByteValue((byte) '!');
+            stream.WriteByteValue(0x01);
+            stream.WriteByteValue(12);
             stream.WriteUInt16(ext.TextGridLeft);
             stream.WriteUInt16(ext.TextGridTop);
             stream.WriteUInt16(ext.TextGridWidth);
             stream.WriteUInt16(ext.TextGridHeight);
-            stream.WriteByte(ext.CellWidth);
-            stream.WriteByte(ext.CellHeight);
-            stream.WriteByte(ext.TextFgColorIndex);
-            stream.WriteByte(ext.TextBgColorIndex);
+            stream.WriteByteValue(ext.CellWidth);
+            stream.WriteByteValue(ext.CellHeight);
+            stream.WriteByteValue(ext.TextFgColorIndex);
+            stream.WriteByteValue(ext.TextBgColorIndex);
             this.WriteSubBlocks(stream, ext.Data);
         }
 
         private void WriteExtension(EndianStream stream, AT_GIF_COMM_EXT ext)
         {
-            stream.WriteByte((byte) '!');
-            stream.WriteByte(0xFE);
+            stream.WriteByteValue((byte) '!');
+            stream.WriteByteValue(0xFE);
             this.WriteSubBlocks(stream, ext.Data);
         }
 
         private void WriteExtension(EndianStream stream, AT_GIF_APPL_EXT ext)
         {
-            stream.WriteByte((byte) '!');
-            stream.WriteByte(0xFF);
+            stream.WriteByteValue((byte) '!');
+            stream.WriteByteValue(0xFF);
             // The block size is always 11. The identifier is written as it is, and the auth code
             // is padded or cut to exactly 3 bytes.
-            stream.WriteByte(11);
+            stream.WriteByteValue(11);
             stream.WriteBytes(ext.Identifier);
             byte[] authentCode = new byte[3];
             Array.Copy(ext.AuthentCode, 0, authentCode, 0, Math.Min(ext.AuthentCode.Length, authentCode.Length));
@@ -1044,12 +1044,12 @@ namespace App.Core
                 {
                     blockSize = (byte) remaining;
                 }
-                stream.WriteByte(blockSize);
+                stream.WriteByteValue(blockSize);
                 stream.Write(data, offset, blockSize);
                 remaining -= blockSize;
                 offset += blockSize;
             }
-            stream.WriteByte(0);
+            stream.WriteByteValue(0);
         }
 
         static GifCodec()

@@ -15,7 +15,7 @@ namespace App.Core
             this.stripsRemaining = StripCount;
             this.encodingType = Type;
             this.rasterLength = RasterLength;
-            this.referenceLine = TiffCodecs.PixelConverter.b(RasterLength);
+            this.referenceLine = App.Metadata.PixelStorage.b(RasterLength);
         }
         #endregion
 
@@ -57,8 +57,8 @@ namespace App.Core
                 int bytesCount = (length + 31 & ~31) >> 3;
                 byte[] row = new byte[bytesCount];
                 TiffCodecs.ArrayHelper.a(row, 0xff);
-                RunEndsRaster = TiffCodecs.PixelConverter.b(length);
-                TiffCodecs.PixelConverter.a(row, 0, RunEndsRaster, length);
+                RunEndsRaster = App.Metadata.PixelStorage.b(length);
+                App.Metadata.PixelStorage.a(row, 0, RunEndsRaster, length);
             }
 
             if (this.invertPixels)

@@ -11,7 +11,7 @@ namespace App.Core
             : base(stream, bitsReversed, invertPixels, RasterLength)
         {
             this.rasterLength = RasterLength;
-            this.referenceLine = TiffCodecs.PixelConverter.b(RasterLength);
+            this.referenceLine = App.Metadata.PixelStorage.b(RasterLength);
         }
         #endregion
 

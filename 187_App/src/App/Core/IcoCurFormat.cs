@@ -18,12 +18,12 @@ namespace App.Core {
 			ImGearSaveOptions saveOptions,
 			bool allocateBuffers) {
 			ArrayList WritingMode = new ArrayList();
-			WritingMode.Add(new SavingColorMode(ImGearColorSpaceIDs.MONOCHROME, 1, 0, null));
-			WritingMode.Add(new SavingColorMode(ImGearColorSpaceIDs.MONOCHROME, 4, 0, null));
-			WritingMode.Add(new SavingColorMode(ImGearColorSpaceIDs.MONOCHROME, 8, 0, null));
-			WritingMode.Add(new SavingColorMode(ImGearColorSpaceIDs.RGBA, 8, 0, null));
+			WritingMode.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
+			WritingMode.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 4, 0, null));
+			WritingMode.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 8, 0, null));
+			WritingMode.Add(new PixelFormat(ImGearColorSpaceIDs.RGBA, 8, 0, null));
 
-			ConversionResult WritingParams = SavingParamsBuilder.Build(page, WritingMode, saveOptions, allocateBuffers);
+			ConversionResult WritingParams = RasterConversion.PrepareForSave(page, WritingMode, saveOptions, allocateBuffers);
 			return WritingParams;
 		}
 
@@ -37,8 +37,8 @@ namespace App.Core {
 
 		// Function returns number of pages in ICO file
 		public override int GetPageCount(EndianStream Stream, FormatOptions FrmtOptions) {
-			Stream.SetByteOrder(IGByteOrder.LittleEndian);
-			Stream.Seek(0, IGSeekOrigin.Begin);
+			Stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
+			Stream.Seek(0, IGSeekOrigin.BEGIN);
 
 			IcoCurHeader lIconDirectory = new IcoCurHeader();
 			if (Stream.CheckLength(16)) {
@@ -51,11 +51,11 @@ namespace App.Core {
 		/// Function to save current page to the ICO or CUR image file.
 		/// </summary>
 		public void WriteImageData(ImGearRasterPage page, EndianStream stream, ImGearCompressions compression, FormatOptions formatOptions, IcoCurIDs id, ImGearSaveOptions saveOptions) {
-			stream.SetByteOrder(IGByteOrder.LittleEndian);
+			stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 
-			using (ConversionResult BSP = base.CreateSavingParams(page, formatOptions, compression, saveOptions)) {
+			using (ConversionResult BSP = base.GetSavingParams(page, formatOptions, compression, saveOptions)) {
 				if (BSP == null) {
-					ImGearException.ThrowError(ImGearErrorCodes.FILE_FORMAT, "The image is incompatible with the output format and/or compression.", 19, (int)compression);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 19, (int)compression);
 				}
 
 				IcoCurHeader lIconHeader = new IcoCurHeader();
@@ -76,7 +76,7 @@ namespace App.Core {
 						foreach (ImGearMetadataNode child in bmpTree.Children) {
 							if (child is ImGearMetadataLeaf) {
 								ImGearMetadataLeaf leaf = (ImGearMetadataLeaf)child;
-								if (leaf.Format == ImGearMetadataFormats.TIFF && leaf.Data is int) {
+								if (leaf.Format == ImGearMetadataFormats.TIF && leaf.Data is int) {
 									switch (leaf.Tag) {
 										case 106: // biXPelsPerMeter  
 											header.BitmapInfo.biXPelsPerMeter = (int)leaf.Data;
@@ -100,27 +100,27 @@ namespace App.Core {
 		}
 
 		private void BuildMetadata(IcoCurHeader header) {
-			header.SetMetadataTree(new ImGearMetadataTree(ImGearMetadataFormats.BMP, 26));
+			header.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.BMP, 26);
 
 			ImGearMetadataTree lTreeIcon = new ImGearMetadataTree(ImGearMetadataFormats.BMP, 2);
-			lTreeIcon.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, 3, header.ResourceType, ImGearNativeDataTypes.t_INT16, true));
-			lTreeIcon.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, 4, header.ImageCount, ImGearNativeDataTypes.t_INT16, true));
+			lTreeIcon.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, 3, header.ResourceType, ImGearNativeDataTypes.INT16, true));
+			lTreeIcon.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, 4, header.ImageCount, ImGearNativeDataTypes.INT16, true));
 
 
 			ImGearMetadataTree lTreeBMP = new ImGearMetadataTree(ImGearMetadataFormats.BMP, 1);
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 100, header.BitmapInfo.biSize, ImGearNativeDataTypes.t_INT32, true));
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 101, header.BitmapInfo.biWidth, ImGearNativeDataTypes.t_INT32, true));
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 102, header.BitmapInfo.biHeight, ImGearNativeDataTypes.t_INT32, true));
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 103, header.BitmapInfo.biPlanes, ImGearNativeDataTypes.t_INT16, true));
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 104, header.BitmapInfo.biBitCount, ImGearNativeDataTypes.t_INT16, true));
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 105, header.BitmapInfo.biCompression, ImGearNativeDataTypes.t_INT32, true));
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 106, header.BitmapInfo.biXPelsPerMeter, ImGearNativeDataTypes.t_INT32, true));
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 107, header.BitmapInfo.biYPelsPerMeter, ImGearNativeDataTypes.t_INT32, true));
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 108, header.BitmapInfo.biClrUsed, ImGearNativeDataTypes.t_INT32, false));
-			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIFF, 109, header.BitmapInfo.biClrImportant, ImGearNativeDataTypes.t_INT32, false));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 100, header.BitmapInfo.biSize, ImGearNativeDataTypes.INT32, true));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 101, header.BitmapInfo.biWidth, ImGearNativeDataTypes.INT32, true));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 102, header.BitmapInfo.biHeight, ImGearNativeDataTypes.INT32, true));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 103, header.BitmapInfo.biPlanes, ImGearNativeDataTypes.INT16, true));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 104, header.BitmapInfo.biBitCount, ImGearNativeDataTypes.INT16, true));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 105, header.BitmapInfo.biCompression, ImGearNativeDataTypes.INT32, true));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 106, header.BitmapInfo.biXPelsPerMeter, ImGearNativeDataTypes.INT32, true));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 107, header.BitmapInfo.biYPelsPerMeter, ImGearNativeDataTypes.INT32, true));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 108, header.BitmapInfo.biClrUsed, ImGearNativeDataTypes.INT32, false));
+			lTreeBMP.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 109, header.BitmapInfo.biClrImportant, ImGearNativeDataTypes.INT32, false));
 
-			header.GetMetadataTree().Children.Add(lTreeIcon);
-			header.GetMetadataTree().Children.Add(lTreeBMP);
+			header.Metadata.Children.Add(lTreeIcon);
+			header.Metadata.Children.Add(lTreeBMP);
 		}
 
 		public override PageCollectionBase
@@ -134,19 +134,19 @@ namespace App.Core {
 
 		public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData,
 				FormatOptions frmtOptions) {
-			igStream.Seek(0, IGSeekOrigin.Begin);
-			igStream.SetByteOrder(IGByteOrder.LittleEndian);
+			igStream.Seek(0, IGSeekOrigin.BEGIN);
+			igStream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 
 			IcoCurHeader lIconHeader = new IcoCurHeader();
 			lIconHeader.ReadHeaderCounts(igStream);
 			if (PageNum < lIconHeader.ImageCount) {
 				int offsetToPage = PageNum * 16;
-				igStream.Seek(offsetToPage, IGSeekOrigin.Current);
+				igStream.Seek(offsetToPage, IGSeekOrigin.CURRENT);
 				lIconHeader.ReadDirectoryEntry(igStream);
 
 				lIconHeader.DirectoryEntry.dwBytesInRes = (uint)igStream.ReadInt32();
 				lIconHeader.DirectoryEntry.dwImageOffset = (uint)igStream.ReadInt32();
-				igStream.Seek(lIconHeader.DirectoryEntry.dwImageOffset, IGSeekOrigin.Begin);
+				igStream.Seek(lIconHeader.DirectoryEntry.dwImageOffset, IGSeekOrigin.BEGIN);
 				lIconHeader.ReadBitmapInfoHeader(igStream);
 
 				if (ReadMetaData) {
@@ -156,7 +156,7 @@ namespace App.Core {
 					if (lIconHeader.BitmapInfo.biBitCount == 4) {
 						lIconHeader.DirectoryEntry.bColorCount = (char)16;
 					} else {
-						ImGearException.ThrowError(ImGearErrorCodes.FIELD, "Bit depth not corresponding to palette color count");
+						ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Bit depth not corresponding to palette color count");
 					}
 				}
 				if (lIconHeader.DirectoryEntry.bColorCount == 0) {
@@ -166,27 +166,27 @@ namespace App.Core {
 						if (lIconHeader.BitmapInfo.biClrUsed > 0 && lIconHeader.BitmapInfo.biClrUsed <= 256) {
 							PaletteSize = lIconHeader.BitmapInfo.biClrUsed;
 						} else {
-							PaletteSize = RasterMath.ColorCountForBitDepth((int)lIconHeader.BitmapInfo.biBitCount);
+							PaletteSize = PaletteHelper.GetEntryCount((int)lIconHeader.BitmapInfo.biBitCount);
 						}
 						int lPaletteLength = PaletteSize;
 						if (lIconHeader.BitmapInfo.biBitCount <= 8) {
 							// every index a pixel of this bit depth can hold must map to an entry
-							lPaletteLength = Math.Max(PaletteSize, RasterMath.ColorCountForBitDepth((int)lIconHeader.BitmapInfo.biBitCount));
+							lPaletteLength = Math.Max(PaletteSize, PaletteHelper.GetEntryCount((int)lIconHeader.BitmapInfo.biBitCount));
 						}
-						lIconHeader.SetPalette(new ImGearRGBQuad[lPaletteLength]);
+						lIconHeader.Palette = new ImGearRGBQuad[lPaletteLength];
 						for (int i = 0; i < PaletteSize; i++) {
-							lIconHeader.GetPalette()[i].Blue = igStream.ReadByte();
-							lIconHeader.GetPalette()[i].Green = igStream.ReadByte();
-							lIconHeader.GetPalette()[i].Red = igStream.ReadByte();
-							lIconHeader.GetPalette()[i].Reserved = igStream.ReadByte();
+							lIconHeader.Palette[i].Blue = igStream.ReadByte();
+							lIconHeader.Palette[i].Green = igStream.ReadByte();
+							lIconHeader.Palette[i].Red = igStream.ReadByte();
+							lIconHeader.Palette[i].Reserved = igStream.ReadByte();
 						}
 						if (lIconHeader.BitmapInfo.biBitCount == 1) {
-							lIconHeader.SetPalette(new ImGearRGBQuad[2]);
-							if (lIconHeader.GetPalette()[0].Red == lIconHeader.GetPalette()[1].Red &&
-								lIconHeader.GetPalette()[0].Green == lIconHeader.GetPalette()[1].Green &&
-								lIconHeader.GetPalette()[0].Blue == lIconHeader.GetPalette()[1].Blue) {
-								lIconHeader.GetPalette()[0].Red = lIconHeader.GetPalette()[0].Green = lIconHeader.GetPalette()[0].Blue = 0;
-								lIconHeader.GetPalette()[1].Red = lIconHeader.GetPalette()[1].Green = lIconHeader.GetPalette()[1].Blue = 255;
+							lIconHeader.Palette = new ImGearRGBQuad[2];
+							if (lIconHeader.Palette[0].Red == lIconHeader.Palette[1].Red &&
+								lIconHeader.Palette[0].Green == lIconHeader.Palette[1].Green &&
+								lIconHeader.Palette[0].Blue == lIconHeader.Palette[1].Blue) {
+								lIconHeader.Palette[0].Red = lIconHeader.Palette[0].Green = lIconHeader.Palette[0].Blue = 0;
+								lIconHeader.Palette[1].Red = lIconHeader.Palette[1].Green = lIconHeader.Palette[1].Blue = 255;
 							}
 						}
 						if (lIconHeader.BitmapInfo.biBitCount == 16 && lIconHeader.BitmapInfo.biCompression == 3) {
@@ -206,17 +206,17 @@ namespace App.Core {
 					// read the palette in case of palette file
 					// every index a pixel of this bit depth can hold must map to an entry
 					int lPaletteLength = Math.Max((int)lIconHeader.DirectoryEntry.bColorCount,
-						RasterMath.ColorCountForBitDepth((int)lIconHeader.BitmapInfo.biBitCount));
-					lIconHeader.SetPalette(new ImGearRGBQuad[lPaletteLength]);
+						PaletteHelper.GetEntryCount((int)lIconHeader.BitmapInfo.biBitCount));
+					lIconHeader.Palette = new ImGearRGBQuad[lPaletteLength];
 					for (int i = 0; i < lIconHeader.DirectoryEntry.bColorCount; i++) {
-						lIconHeader.GetPalette()[i].Blue = igStream.ReadByte();
-						lIconHeader.GetPalette()[i].Green = igStream.ReadByte();
-						lIconHeader.GetPalette()[i].Red = igStream.ReadByte();
-						lIconHeader.GetPalette()[i].Reserved = igStream.ReadByte();
+						lIconHeader.Palette[i].Blue = igStream.ReadByte();
+						lIconHeader.Palette[i].Green = igStream.ReadByte();
+						lIconHeader.Palette[i].Red = igStream.ReadByte();
+						lIconHeader.Palette[i].Reserved = igStream.ReadByte();
 					}
 				}
 			} else {
-				ImGearException.ThrowError(ImGearErrorCodes.RESOURCE_NOT_PRESENT, "Required page not present in the file.");
+				ImGearException.ThrowError(ImGearErrorCodes.PAGE_NOT_PRESENT, "Required page not present in the file.");
 			}
 			return lIconHeader;
 		}
@@ -224,10 +224,10 @@ namespace App.Core {
 		private bool HasValidDimensions(EndianStream Stream, IcoCurHeader UniqueHeader) {
 			bool Result = UniqueHeader.DirectoryEntry.bHeight > 0 && UniqueHeader.DirectoryEntry.bWidth > 0;
 			if (!Result) {
-				Stream.SetByteOrder(IGByteOrder.LittleEndian);
+				Stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 				UniqueHeader.DirectoryEntry.dwBytesInRes = (uint)Stream.ReadInt32();
 				UniqueHeader.DirectoryEntry.dwImageOffset = (uint)Stream.ReadInt32();
-				Stream.Seek(UniqueHeader.DirectoryEntry.dwImageOffset, IGSeekOrigin.Begin);
+				Stream.Seek(UniqueHeader.DirectoryEntry.dwImageOffset, IGSeekOrigin.BEGIN);
 				UniqueHeader.BitmapInfo.biSize = Stream.ReadInt32();
 				UniqueHeader.BitmapInfo.biWidth = Stream.ReadInt32();
 				UniqueHeader.BitmapInfo.biHeight = Stream.ReadInt32();
@@ -238,8 +238,8 @@ namespace App.Core {
 
 		public bool CheckIcoCurSignature(EndianStream Stream, IcoCurIDs Id) {
 			bool Result = false;
-			Stream.SetByteOrder(IGByteOrder.LittleEndian);
-			Stream.Seek(0, IGSeekOrigin.Begin);
+			Stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
+			Stream.Seek(0, IGSeekOrigin.BEGIN);
 
 			if (Stream.CheckLength(16)) {
 				IcoCurHeader UniqueHeader = new IcoCurHeader();
@@ -324,11 +324,11 @@ namespace App.Core {
 				ImGearArrayRef raster = dib.GetRaster(i);
 				pDIBRow = (byte[])raster.Content;
 
-				stream.Seek(lPosition, IGSeekOrigin.Begin);
+				stream.Seek(lPosition, IGSeekOrigin.BEGIN);
 				lColorByte = stream.ReadBytes(colorLineSize);
 				lPosition = (int)stream.Position;
 
-				stream.Seek(lMaskPosition, IGSeekOrigin.Begin);
+				stream.Seek(lMaskPosition, IGSeekOrigin.BEGIN);
 				lMaskByte = stream.ReadBytes(maskLineSize);
 				lMaskPosition = (int)stream.Position;
 
@@ -376,7 +376,7 @@ namespace App.Core {
 			ImGearResolution lDisplayResolution = new ImGearResolution();
 			lDisplayResolution.XDenominator = lDisplayResolution.YDenominator = 1;
 			lDisplayResolution.XNumerator = lDisplayResolution.YNumerator = 0;
-			lDisplayResolution.Units = ImGearResolutionUnits.INCH;
+			lDisplayResolution.Units = ImGearResolutionUnits.INCHES;
 
 			ImGearColorSpaceIDs lColorSpace;
 			int[] lBitDepths;
@@ -404,13 +404,13 @@ namespace App.Core {
 				// use indexed DIB
 				lBitDepths = new int[2];
 				lBitDepths[0] = lBitDepths[1] = Hdr.BitmapInfo.biBitCount;
-				lColorSpace = ImGearColorSpaceIDs.MONOCHROME;
+				lColorSpace = ImGearColorSpaceIDs.Indexed;
 			}
 
 			res = new ImGearRasterPage(width, height, new ImGearColorSpace(lColorSpace), lBitDepths, false);
 			res.DIB.ImageResolution = lDisplayResolution;
 
-			res.Metadata.Child = Hdr.GetMetadataTree();
+			res.Metadata.Child = Hdr.Metadata;
 
 			return res;
 		}
@@ -439,10 +439,10 @@ namespace App.Core {
 				// the reading dwBytesInRes, dwImageOffset values should be made by callee
 			}
 			public void WriteDirectoryEntry(EndianStream e) {
-				e.WriteByte((byte)DirectoryEntry.bWidth);
-				e.WriteByte((byte)DirectoryEntry.bHeight);
-				e.WriteByte((byte)DirectoryEntry.bColorCount);
-				e.WriteByte((byte)DirectoryEntry.bResereved);
+				e.WriteByteValue((byte)DirectoryEntry.bWidth);
+				e.WriteByteValue((byte)DirectoryEntry.bHeight);
+				e.WriteByteValue((byte)DirectoryEntry.bColorCount);
+				e.WriteByteValue((byte)DirectoryEntry.bResereved);
 				e.WriteInt16(DirectoryEntry.wPlanes);
 				e.WriteInt16(DirectoryEntry.wBitCount);
 				// the writing dwBytesInRes, dwImageOffset values should be made by callee
@@ -462,7 +462,7 @@ namespace App.Core {
 					BitmapInfo.biClrImportant = e.ReadInt32();
 				}
 				catch (EndOfStreamException) {
-					ImGearException.ThrowError(ImGearErrorCodes.FIELD, "ICO header read failed.");
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "ICO header read failed.");
 				}
 			}
 			public void WriteBitmapInfoHeader(EndianStream e) {
@@ -481,7 +481,7 @@ namespace App.Core {
 			public override ImGearCompressions CommonCompression { get { return ImGearCompressions.NONE; } }
 		}
 
-		public class IcoCurOptions : FormatOptions {
+		public partial class IcoCurOptions : FormatOptions {
 			public IcoCurOptions() {
 			}
 		}
@@ -491,31 +491,31 @@ namespace App.Core {
 				iconDirectory = new IcoCurHeader();
 			}
 			public void Read(EndianStream stream) {
-				stream.Seek(0, IGSeekOrigin.Begin);
-				stream.SetByteOrder(IGByteOrder.LittleEndian);
+				stream.Seek(0, IGSeekOrigin.BEGIN);
+				stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 				iconDirectory.ReadHeaderCounts(stream);
-				PagesOffsets = new int[iconDirectory.ImageCount];
+				pageOffsets = new int[iconDirectory.ImageCount];
 
 				// get icon Offsets 
 				long lPageSize;
 				for (int i = 0; i < iconDirectory.ImageCount; i++) {
 					// directory entries follow the 6-byte header, 16 bytes each
 					lPageSize = 6 + i * 16;
-					stream.Seek(lPageSize, IGSeekOrigin.Begin);
+					stream.Seek(lPageSize, IGSeekOrigin.BEGIN);
 					iconDirectory.ReadDirectoryEntry(stream);
 					iconDirectory.DirectoryEntry.dwBytesInRes = (uint)stream.ReadInt32();
 					iconDirectory.DirectoryEntry.dwImageOffset = (uint)stream.ReadInt32();
-					PagesOffsets[i] = (int)iconDirectory.DirectoryEntry.dwImageOffset;
+					pageOffsets[i] = (int)iconDirectory.DirectoryEntry.dwImageOffset;
 				}
 			}
 			public void GetMetadata() {
-				SetMetadataTree(new ImGearMetadataTree(ImGearMetadataFormats.BMP, 26));
+				Metadata = new ImGearMetadataTree(ImGearMetadataFormats.BMP, 26);
 
 				ImGearMetadataTree lTreeIcon = new ImGearMetadataTree(ImGearMetadataFormats.BMP, 2);
-				lTreeIcon.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, 3, iconDirectory.ResourceType, ImGearNativeDataTypes.t_INT16, true));
-				lTreeIcon.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, 4, iconDirectory.ImageCount, ImGearNativeDataTypes.t_INT16, true));
+				lTreeIcon.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, 3, iconDirectory.ResourceType, ImGearNativeDataTypes.INT16, true));
+				lTreeIcon.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BMP, 4, iconDirectory.ImageCount, ImGearNativeDataTypes.INT16, true));
 
-				GetMetadataTree().Children.Add(lTreeIcon);
+				Metadata.Children.Add(lTreeIcon);
 			}		
 			public void Write(EndianStream stream) { }
 		}

@@ -9,7 +9,7 @@ namespace App.Core{
 	/// Handles only the cursor variant of the shared icon/cursor format. Detection and writing both
 	/// pass IcoCurIDs.CUR, so icon files are neither matched nor produced by this handler.
 	/// </summary>
-	internal class IcoCurFormatHandler:RasterFormatBase
+	internal partial class IcoCurFormatHandler:RasterFormatBase
 	{
 
 

@@ -29,15 +29,15 @@ namespace App.Core
 		public static ImGearMetadataTree CreateResolutionMetadata(IImGearResolution iieResolution)
 		{
 			ImGearMetadataTree resolutionRoot = new 
-				ImGearMetadataTree(ImGearMetadataFormats.PHOTOSHOP, PhotoshopConstants.ResolutionInfoId, "Resolution");
+				ImGearMetadataTree(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP, PhotoshopConstants.ResolutionInfoId, "Resolution");
 						
 			// The record is 4 + 2 + 2 + 4 + 2 + 2 = 16 bytes, matching the six writes below.
 			UInt32 dataSize = 16;
 			byte[] hrData = new Byte[dataSize];
 
-			EndianStream hrStream = EndianStream.CreateStream(hrData, 0, hrData.Length, IGStreamAccess.GS_WRITE);
+			EndianStream hrStream = EndianStream.OpenBuffer(hrData, 0, hrData.Length, IGStreamAccess.WRITE);
 
-			hrStream.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			hrStream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			// This changes the passed-in resolution object itself, so the caller sees inch units
 			// afterwards.
@@ -63,15 +63,15 @@ namespace App.Core
 
 			// The write order is hRes, hResUnit, widthUnit, then the vertical fields.
 			// ReadResolutionInfo reads in this same order.
-			hrStream.Write((Int32)resolution.hRes);
-			hrStream.Write((Int16)resolution.hResUnit);
-			hrStream.Write((Int16)resolution.widthUnit);
-			hrStream.Write((Int32)resolution.vRes);
-			hrStream.Write((Int16)resolution.vResUnit);
-			hrStream.Write((Int16)resolution.heightUnit);
+			hrStream.WriteInt32((Int32)resolution.hRes);
+			hrStream.WriteInt16((Int16)resolution.hResUnit);
+			hrStream.WriteInt16((Int16)resolution.widthUnit);
+			hrStream.WriteInt32((Int32)resolution.vRes);
+			hrStream.WriteInt16((Int16)resolution.vResUnit);
+			hrStream.WriteInt16((Int16)resolution.heightUnit);
 			
 			resolutionRoot.Children.Add(new ImGearMetadataLeaf(
-				ImGearMetadataFormats.PHOTOSHOP,
+				ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 				2,
 				hrData.Length,
 				ImGearNativeDataTypes.INT16,
@@ -79,7 +79,7 @@ namespace App.Core
 				"PhotoshopImageResourceSize"));
 
 			resolutionRoot.Children.Add(new ImGearMetadataLeaf(
-				ImGearMetadataFormats.PHOTOSHOP,
+				ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 				4,
 				hrData,
 				ImGearNativeDataTypes.UINT8, false));
@@ -117,13 +117,13 @@ namespace App.Core
 		{
 			// The caller has already read the 32-bit data size. Stepping back 4 bytes rereads it
 			// here, so this method must be called straight after that size is read.
-			eds.Seek(-4, IGSeekOrigin.GS_CURRENT);
+			eds.Seek(-4, IGSeekOrigin.CURRENT);
 			Int32 imageSize = eds.ReadInt32();
 
 			// If the stated size runs past the stream, null is returned and nothing is read.
 			if (eds.CheckLength(eds.Position + imageSize))
 			{
-				byte[] xmpData = eds.Read(imageSize);
+				byte[] xmpData = eds.ReadBytes(imageSize);
 
 				using (Stream xmpStream = new MemoryStream(xmpData, false))
 				{
@@ -155,7 +155,7 @@ namespace App.Core
 			string fourID;
 			byte[] fourIDData = new Byte[4];
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			UInt16 resourceID;
 
@@ -173,7 +173,7 @@ namespace App.Core
 			{
 				eds.Read(fourIDData, 0, fourIDData.Length);
 				
-				fourID = PsdStringCodec.GetString(
+				fourID = TextCodec.GetDefaultString(
 					fourIDData.Length, fourIDData, 0);
 							
 				// Blocks whose ID is not "8BIM" are not added. Only the 4 ID bytes are consumed
@@ -185,7 +185,7 @@ namespace App.Core
 
 					IImGearMetadataDictRecord resourceRecord = 
 						ImGearMetadataDictionary.LookUp(
-						ImGearMetadataFormats.PHOTOSHOP,
+						ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 						(int)resourceID);
 
 					// A resource the dictionary knows by this ID gets no name. Any other resource
@@ -199,10 +199,10 @@ namespace App.Core
 					// 3 bytes (1 + 3 = 4), 4 reads 5 bytes.
 					captionSize = eds.ReadByte();
 					dataSize = captionSize;
-					captionBytes = eds.Read(captionSize % 2 == 0 ? captionSize + 1 : captionSize);
+					captionBytes = eds.ReadBytes(captionSize % 2 == 0 ? captionSize + 1 : captionSize);
 
 					ImGearMetadataTree resource = new 
-						ImGearMetadataTree(ImGearMetadataFormats.PHOTOSHOP, resourceID, resourceName);
+						ImGearMetadataTree(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP, resourceID, resourceName);
 
 					dataSize = eds.ReadInt32();
 
@@ -215,16 +215,16 @@ namespace App.Core
 							// A caption leaf is added only for a non-empty name.
 							resource.Children.Add(
 								new ImGearMetadataLeaf(
-								ImGearMetadataFormats.PHOTOSHOP,
+								ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 								PhotoshopConstants.CaptionId,
-								PsdStringCodec.GetString(captionBytes),
+								TextCodec.GetString(captionBytes),
 								ImGearNativeDataTypes.STRING, false, "Caption"));
 						}
 
 						// Tag 2 holds the data size and is read back by VirtualStreamWriteTag.
 						resource.Children.Add(
 							new ImGearMetadataLeaf(
-							ImGearMetadataFormats.PHOTOSHOP,
+							ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 							2,
 							dataSize,
 							ImGearNativeDataTypes.INT16,
@@ -235,13 +235,13 @@ namespace App.Core
 						{
 							case PhotoshopConstants.IptcId:
 							{
-								dataBytes = eds.Read(dataSize);
+								dataBytes = eds.ReadBytes(dataSize);
 
-								EndianStream imgearStream = EndianStream.CreateStream(
-									dataBytes, 0, dataBytes.Length, IGStreamAccess.GS_READ);
+								EndianStream imgearStream = EndianStream.OpenBuffer(
+									dataBytes, 0, dataBytes.Length, IGStreamAccess.READ);
 
 								ImGearMetadataTree multiTag = MetadataSerializer.ReadMetadata(imgearStream,
-									ImGearMetadataFormats.PHOTOSHOP, PhotoshopConstants.IptcId);
+									ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP, PhotoshopConstants.IptcId);
 
 								if (multiTag != null)
 								{
@@ -269,7 +269,7 @@ namespace App.Core
 
 								// The data is padded to even length, so an odd size skips one pad
 								// byte. For example, a 7-byte block is followed by 1 pad byte.
-								eds.Seek(dataSize % 2 == 0 ? 0 : 1, IGSeekOrigin.GS_CURRENT);
+								eds.Seek(dataSize % 2 == 0 ? 0 : 1, IGSeekOrigin.CURRENT);
 
 								break;
 							}
@@ -278,23 +278,23 @@ namespace App.Core
 							{
 								resource.Children.Add(LoadXmpTree(eds));
 
-								eds.Seek(dataSize % 2 == 0 ? 0 : 1, IGSeekOrigin.GS_CURRENT);
+								eds.Seek(dataSize % 2 == 0 ? 0 : 1, IGSeekOrigin.CURRENT);
 
 								break;
 							}
 
 							default:
 							{
-								dataBytes = eds.Read(dataSize);
+								dataBytes = eds.ReadBytes(dataSize);
 
 								resource.Children.Add(
 									new ImGearMetadataLeaf(
-									ImGearMetadataFormats.PHOTOSHOP,
+									ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 									4,
 									dataBytes,
 									ImGearNativeDataTypes.UINT8, false));
 
-								eds.Seek(dataSize % 2 == 0 ? 0 : 1, IGSeekOrigin.GS_CURRENT);
+								eds.Seek(dataSize % 2 == 0 ? 0 : 1, IGSeekOrigin.CURRENT);
 
 								break;
 							}
@@ -317,7 +317,7 @@ namespace App.Core
 
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			PSD_RESOLUTION resolution;
 
@@ -336,37 +336,37 @@ namespace App.Core
 			resolutionRoot = new ImGearMetadataTree(format, tag);
 
 			resolutionRoot.Children.Add(new 
-				ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_RESOLUTION, 
+				ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_RESOLUTIONINFO, 
 				0, 
 				resolution.hRes,
 				ImGearNativeDataTypes.UINT32, false));
 
 			resolutionRoot.Children.Add(new 
-				ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_RESOLUTION, 
+				ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_RESOLUTIONINFO, 
 				1, 
 				resolution.hResUnit,
 				ImGearNativeDataTypes.UINT32, false));
 
 			resolutionRoot.Children.Add(new 
-				ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_RESOLUTION, 
+				ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_RESOLUTIONINFO, 
 				2, 
 				resolution.widthUnit,
 				ImGearNativeDataTypes.UINT32, false));
 
 			resolutionRoot.Children.Add(new 
-				ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_RESOLUTION, 
+				ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_RESOLUTIONINFO, 
 				3, 
 				resolution.vRes,
 				ImGearNativeDataTypes.UINT32, false));
 
 			resolutionRoot.Children.Add(new 
-				ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_RESOLUTION, 
+				ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_RESOLUTIONINFO, 
 				4, 
 				resolution.vResUnit,
 				ImGearNativeDataTypes.UINT32, false));
 
 			resolutionRoot.Children.Add(new 
-				ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_RESOLUTION, 
+				ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_RESOLUTIONINFO, 
 				5, 
 				resolution.heightUnit,
 				ImGearNativeDataTypes.UINT32, false));
@@ -385,7 +385,7 @@ namespace App.Core
 	
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			if (eds.Length > 28)
 			{
@@ -403,7 +403,7 @@ namespace App.Core
 					return albumInfoRoot;
 				}
 
-				byte[] VoiceUnicode = eds.Read(2 * stringLength);
+				byte[] VoiceUnicode = eds.ReadBytes(2 * stringLength);
 
 				Encoding unicodeEncoding = Encoding.BigEndianUnicode;
 
@@ -416,7 +416,7 @@ namespace App.Core
 					return albumInfoRoot;
 				}
 
-				VoiceUnicode = eds.Read(2 * stringLength);
+				VoiceUnicode = eds.ReadBytes(2 * stringLength);
 
 				psdVersion.Description =
 					unicodeEncoding.GetString(VoiceUnicode, 0, VoiceUnicode.Length);
@@ -426,27 +426,27 @@ namespace App.Core
 				albumInfoRoot = new ImGearMetadataTree(format, tag);
 
 				albumInfoRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_VERSIONINFO, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_VERSIONINFO, 
 					0, psdVersion.Length,
 					ImGearNativeDataTypes.UINT32, false));
 
 				albumInfoRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_VERSIONINFO, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_VERSIONINFO, 
 					1, psdVersion.Flags,
-					 ImGearNativeDataTypes.BYTE, false));
+					 ImGearNativeDataTypes.UINT8, false));
 
 				albumInfoRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_VERSIONINFO, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_VERSIONINFO, 
 					2, psdVersion.Caption,
 					ImGearNativeDataTypes.STRING, false));
 
 				albumInfoRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_VERSIONINFO, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_VERSIONINFO, 
 					3, psdVersion.Description,
 					ImGearNativeDataTypes.STRING, false));
 
 				albumInfoRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_VERSIONINFO, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_VERSIONINFO, 
 					4, psdVersion.Version,
 					ImGearNativeDataTypes.UINT32, false));
 			}
@@ -472,7 +472,7 @@ namespace App.Core
 
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			if (eds.Length > 28)
 			{
@@ -494,47 +494,47 @@ namespace App.Core
 				thumbnailRoot = new ImGearMetadataTree(format, tag);
 
 				thumbnailRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_THUMBNAIL, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_THUMBNAILINFO, 
 					0, thumbnail.dwFormat,
 					ImGearNativeDataTypes.UINT32, false));
 
 				thumbnailRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_THUMBNAIL, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_THUMBNAILINFO, 
 					1, thumbnail.dwWidth,
 					ImGearNativeDataTypes.UINT32, false));
 
 				thumbnailRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_THUMBNAIL, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_THUMBNAILINFO, 
 					2, thumbnail.dwHeight,
 					ImGearNativeDataTypes.UINT32, false));
 
 				thumbnailRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_THUMBNAIL, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_THUMBNAILINFO, 
 					3, thumbnail.dwWidthBytes,
 					ImGearNativeDataTypes.UINT32, false));
 
 				thumbnailRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_THUMBNAIL, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_THUMBNAILINFO, 
 					4, thumbnail.dwSize,
 					ImGearNativeDataTypes.UINT32, false));
 
 				thumbnailRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_THUMBNAIL, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_THUMBNAILINFO, 
 					5, thumbnail.dwCompSize,
 					ImGearNativeDataTypes.UINT32, false));
 
 				thumbnailRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_THUMBNAIL, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_THUMBNAILINFO, 
 					6, thumbnail.wBpp,
 					ImGearNativeDataTypes.INT16, false));
 
 				thumbnailRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_THUMBNAIL, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_THUMBNAILINFO, 
 					7, thumbnail.wPlans,
 					ImGearNativeDataTypes.INT16, false));
 
 				thumbnailRoot.Children.Add(new 
-					ImGearMetadataLeaf(ImGearMetadataFormats.PHOTOSHOP_THUMBNAIL, 
+					ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP_THUMBNAILINFO, 
 					8, thumbnail.lOffset,
 					ImGearNativeDataTypes.INT32, false));
 			}
@@ -549,19 +549,19 @@ namespace App.Core
 
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			// Empty data gives null, not an empty leaf.
 			if (eds.Length > 0)
 			{
 				// The whole resource is handed to the name parser in one read.
-				byte[] alpha = eds.Read((int)eds.Length);
+				byte[] alpha = eds.ReadBytes((int)eds.Length);
 
 				string[] alphaBitsArray = 
 					TiffCodec.TiffHeader.CreateExtraChannelsNamesU(alpha);
 
 				alphaBits = new ImGearMetadataLeaf(
-					ImGearMetadataFormats.PHOTOSHOP,
+					ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 					PhotoshopConstants.UnicodeAlphaNamesId,
 					alphaBitsArray,
 					ImGearNativeDataTypes.STRING, false, "UnicodeAlphaNames");
@@ -577,17 +577,17 @@ namespace App.Core
 
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			if (eds.Length > 0)
 			{
-				byte[] alpha = eds.Read((int)eds.Length);
+				byte[] alpha = eds.ReadBytes((int)eds.Length);
 
 				string[] alphaNamesArray = 
 					TiffCodec.TiffHeader.CreateExtraChannelsNames(alpha);
 
 				alphaNames = new ImGearMetadataLeaf(
-					ImGearMetadataFormats.PHOTOSHOP,
+					ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 					PhotoshopConstants.AlphaNamesId,
 					alphaNamesArray,
 					ImGearNativeDataTypes.STRING, false, "AlphaNames");
@@ -603,14 +603,14 @@ namespace App.Core
 
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			if (eds.Length > 0)
 			{
 				Int16 index = eds.ReadInt16();
 
 				transparencyIndex = new ImGearMetadataLeaf(
-					ImGearMetadataFormats.PHOTOSHOP,
+					ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 					PhotoshopConstants.TransparencyIndexId,
 					index,
 					ImGearNativeDataTypes.UINT16, false, "TransparencyIndex");
@@ -626,7 +626,7 @@ namespace App.Core
 			
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			// Each identifier is a big-endian 32-bit value. Trailing bytes that do not make a full
 			// value are ignored: 10 bytes gives 2 identifiers.
@@ -648,7 +648,7 @@ namespace App.Core
 					alphaIdentifiersRoot = new ImGearMetadataTree(format, tag);
 
 					alphaIdentifiersRoot.Children.Add(new ImGearMetadataLeaf(
-						ImGearMetadataFormats.PHOTOSHOP,
+						ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 						PhotoshopConstants.AlphaIdentifiersId,
 						identifiers,
 						ImGearNativeDataTypes.INT32, false, "PhotoshopAlphaIdentifiers"));
@@ -669,9 +669,9 @@ namespace App.Core
 			
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
-			byte[] iccProfile = eds.Read((int)eds.Length);
+			byte[] iccProfile = eds.ReadBytes((int)eds.Length);
 
 			iccProfileRoot = new ImGearMetadataTree(format, tag);
 
@@ -697,11 +697,11 @@ namespace App.Core
 
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			if (eds.Length > 0)
 			{
-				byte[] cpt = eds.Read((int)eds.Length);
+				byte[] cpt = eds.ReadBytes((int)eds.Length);
 
 				string[] captionArray = 
 					TiffCodec.TiffHeader.CreateExtraChannelsNames(cpt);
@@ -711,7 +711,7 @@ namespace App.Core
 				if (captionArray.Length > 0)
 				{    
 					caption = new ImGearMetadataLeaf(
-						ImGearMetadataFormats.PHOTOSHOP,
+						ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 						PhotoshopConstants.CaptionId,
 						captionArray[0],
 						ImGearNativeDataTypes.STRING, false, "Caption");
@@ -728,18 +728,18 @@ namespace App.Core
 
 			eds.Position = 0;
 
-			eds.SetByteOrder(IGByteOrder.GBO_MOTOROLA);
+			eds.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			if (eds.Length > 0)
 			{
-				byte[] profileBytes = eds.Read((int)eds.Length);
+				byte[] profileBytes = eds.ReadBytes((int)eds.Length);
 
 				// The profile object is not kept. Only its construction is run on the bytes before
 				// they are stored.
 				new ImGearColorProfile(profileBytes);
 
 				iccProfile = new ImGearMetadataLeaf(
-					ImGearMetadataFormats.PHOTOSHOP,
+					ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
 					PhotoshopConstants.IccProfileId,
 					profileBytes,
 					ImGearNativeDataTypes.UINT8, false, "ICCProfile");
@@ -868,7 +868,7 @@ namespace App.Core
 						// Each step grows the buffer and then fills its new tail, so the fields
 						// must be appended in block order.
 						outputBytes = (byte[]) 
-							ArrayHelper.ArraysTNG(outputBytes, outputBytes.Length + PhotoShopID.Length);
+							ArrayResizer.Resize(outputBytes, outputBytes.Length + PhotoShopID.Length);
 
 						int index1 = PhotoShopID.Length - 1;
 						int index2 = outputBytes.Length - 1;
@@ -880,10 +880,10 @@ namespace App.Core
 						}
 
 						outputBytes = (byte[]) 
-							ArrayHelper.ArraysTNG(outputBytes, outputBytes.Length + 2);
+							ArrayResizer.Resize(outputBytes, outputBytes.Length + 2);
 
-						tempBytes = ArrayHelper.ConvertNumberArrayToByte(
-							2, iidData, 0, IGByteOrder.GBO_MOTOROLA);
+						tempBytes = ArrayResizer.a(
+							2, iidData, 0, IGByteOrder.BIG_ENDIAN);
 						
 						outputBytes[outputBytes.Length - 2] =
 							tempBytes[0];
@@ -894,14 +894,14 @@ namespace App.Core
 						if (name != null)
 						{
 							byte[] nameBytes = 
-								PsdStringCodec.GetBytes(name);
+								TextCodec.GetDefaultBytes(name);
 
 							// The pad makes the length byte plus the name even: a 5-byte name gets
 							// no pad (6 bytes), a 4-byte name gets 1 (6 bytes).
 							int pad = 1 - (nameBytes.Length % 2);
 
 							outputBytes  =
-								(byte[]) ArrayHelper.ArraysTNG(outputBytes, outputBytes.Length + 1 + nameBytes.Length + pad);
+								(byte[]) ArrayResizer.Resize(outputBytes, outputBytes.Length + 1 + nameBytes.Length + pad);
 
 							outputBytes[outputBytes.Length - 1 - nameBytes.Length  - pad] =
 								(byte) nameBytes.Length;
@@ -917,7 +917,7 @@ namespace App.Core
 							// With no name, two zero bytes are written: a zero length plus one pad
 							// byte.
 							outputBytes  =
-								(byte[]) ArrayHelper.ArraysTNG(outputBytes, outputBytes.Length + 2);
+								(byte[]) ArrayResizer.Resize(outputBytes, outputBytes.Length + 2);
 							
 							outputBytes[outputBytes.Length - 2] =
 								outputBytes[outputBytes.Length - 1] =
@@ -925,10 +925,10 @@ namespace App.Core
 						}
 
 						outputBytes  =
-							(byte[]) ArrayHelper.ArraysTNG(outputBytes, outputBytes.Length + 4);
+							(byte[]) ArrayResizer.Resize(outputBytes, outputBytes.Length + 4);
 						
-						tempBytes = ArrayHelper.ConvertNumberArrayToByte(
-							4, intSize, 0, IGByteOrder.GBO_MOTOROLA);
+						tempBytes = ArrayResizer.ConvertNumberArrayToByte(
+							4, intSize, 0, IGByteOrder.BIG_ENDIAN);
 
 						outputBytes[outputBytes.Length - 4] =
 							tempBytes[0];
@@ -943,7 +943,7 @@ namespace App.Core
 							tempBytes[3];
 						
 						outputBytes  =
-							(byte[]) ArrayHelper.ArraysTNG(outputBytes, outputBytes.Length + array.Length);
+							(byte[]) ArrayResizer.Resize(outputBytes, outputBytes.Length + array.Length);
 
 						index1 = array.Length - 1;
 						index2 = outputBytes.Length - 1;
@@ -959,7 +959,7 @@ namespace App.Core
 						if (size % 2 > 0)
 						{
 							outputBytes = (byte[]) 
-								ArrayHelper.ArraysTNG(outputBytes, outputBytes.Length + 1);
+								ArrayResizer.Resize(outputBytes, outputBytes.Length + 1);
 						}
 					}
 				}
@@ -1046,11 +1046,11 @@ namespace App.Core
 			{
 			}
 
-			public static byte[] PsdSignature = PsdStringCodec.GetBytes("8BPS");
-			public static byte[] ResourceSignatureBytes = PsdStringCodec.GetBytes("8BIM");
-			public static byte[] Signature64Bytes = PsdStringCodec.GetBytes("8B64");
-			public static byte[] Layer16Signature = PsdStringCodec.GetBytes("Lr16");
-			public static byte[] Layer32Signature = PsdStringCodec.GetBytes("Lr32");
+			public static byte[] PsdSignature = TextCodec.GetDefaultBytes("8BPS");
+			public static byte[] ResourceSignatureBytes = TextCodec.GetDefaultBytes("8BIM");
+			public static byte[] Signature64Bytes = TextCodec.GetDefaultBytes("8B64");
+			public static byte[] Layer16Signature = TextCodec.GetDefaultBytes("Lr16");
+			public static byte[] Layer32Signature = TextCodec.GetDefaultBytes("Lr32");
 		}
 
 		internal struct PSD_RESOLUTION

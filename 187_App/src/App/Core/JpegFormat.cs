@@ -24,7 +24,7 @@ namespace App.Core
 					case 19:
 						break;
 					default:
-						global::ImageGear.Core.ImGearException.ThrowError(global::ImageGear.Core.ImGearErrorCodes.FormatNotSupported, "JFIF ExtensionCode is wrong.");
+						global::ImageGear.Core.ImGearException.ThrowError(global::ImageGear.Core.ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "JFIF ExtensionCode is wrong.");
 						break;
 					}
 				}
@@ -35,7 +35,7 @@ namespace App.Core
 					var jpegheader = header.JPEGHeader;
 					// The page is always 8 bits per channel across three RGB channels, sized from
 					// the JFIF thumbnail width and height in the header.
-					global::ImageGear.Core.ImGearRasterPage result = new global::ImageGear.Core.ImGearRasterPage((int)jpegheader.JFIF.ThumbnailWidth, (int)jpegheader.JFIF.ThumbnailHeight, new global::ImageGear.Core.ImGearColorSpace(global::ImageGear.Core.ImGearColorSpaceIDs.Rgb), new int[]
+					global::ImageGear.Core.ImGearRasterPage result = new global::ImageGear.Core.ImGearRasterPage((int)jpegheader.JFIF.ThumbnailWidth, (int)jpegheader.JFIF.ThumbnailHeight, new global::ImageGear.Core.ImGearColorSpace(global::ImageGear.Core.ImGearColorSpaceIDs.RGB), new int[]
 					{
 						8,
 						8,
@@ -48,17 +48,17 @@ namespace App.Core
 				{
 					// Rewinds to the start so the JPEG decoder reads the thumbnail from its first
 					// byte, whatever the stream position before.
-					stream.Seek(0L, global::ImageGear.Core.IGSeekOrigin.Begin);
+					stream.Seek(0L, global::ImageGear.Core.IGSeekOrigin.BEGIN);
 					ImGearFileFormats.Filters.Get(ImGearFormats.Jpeg);
 					var jpegheader = this.JPEGHeader;
-					JpegFormat.a((DibBuffer)page.DIB, stream, jpegheader);
+					JpegFormat.a((ArrayDIB)page.DIB, stream, jpegheader);
 				}
 
 				public override ImGearCompressions CommonCompression
 				{
 					get
 					{
-						return ImGearCompressions.Jpeg;
+						return ImGearCompressions.JPEG;
 					}
 				}
 

@@ -120,12 +120,12 @@ namespace App.Core
 			{
 				if (bitCount > 0)
 				{
-					stream.WriteByte((byte)(bitBuffer & 0xFFu));
+					stream.WriteByteValue((byte)(bitBuffer & 0xFFu));
 				}
 			}
 			else if (bitPosition < 32)
 			{
-				stream.WriteByte((byte)(bitBuffer >> 24));
+				stream.WriteByteValue((byte)(bitBuffer >> 24));
 			}
 		}
 
@@ -151,7 +151,7 @@ namespace App.Core
 			while (bitCount >= 8)
 			{
 				byte value = (byte)(bitBuffer & 0xFFu);
-				stream.WriteByte(value);
+				stream.WriteByteValue(value);
 				bitBuffer >>= 8;
 				bitCount -= 8;
 			}
@@ -168,7 +168,7 @@ namespace App.Core
 			while (bitPosition <= 24)
 			{
 				byte value = (byte)(bitBuffer >> 24);
-				stream.WriteByte(value);
+				stream.WriteByteValue(value);
 				bitBuffer <<= 8;
 				bitPosition += 8;
 			}

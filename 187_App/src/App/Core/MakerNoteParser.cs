@@ -47,17 +47,17 @@ namespace App.Core
 			// build Makernote tag
 			m_makerNoteTree.
 				Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)IGMetadataFormats.EXIF_MAKER_NOTE, (int)ExifTags.MAKER_NOTE_TYPE,
-					m_headerRecord.Type, ImGearNativeDataTypes.IG_NDT_INT32, true));
+					m_headerRecord.Type, ImGearNativeDataTypes.INT32, true));
 			if (m_prefix != null)	
 			{
 				// we have IFD prefix
 				m_makerNoteTree.
 					Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)IGMetadataFormats.EXIF_MAKER_NOTE, (int)ExifTags.MAKER_NOTE_PREFIX, 
-						m_prefix, ImGearNativeDataTypes.IG_NDT_BYTE, true));
+						m_prefix, ImGearNativeDataTypes.UINT8, true));
 			}
 			// build entries info
 			m_makerNoteTree.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)IGMetadataFormats.EXIF_MAKER_NOTE, (int)ExifTags.MAKER_NOTE_ENTRIES,
-							m_makerNoteData, ImGearNativeDataTypes.IG_NDT_BYTE, true));
+							m_makerNoteData, ImGearNativeDataTypes.UINT8, true));
 		
 			// build tree defined by IFD
 			if (m_headerRecord.Type != MakerNoteType.UNKNOWN && m_IFDTree != null && m_IFDTree.Children.Count > 0)
@@ -299,11 +299,11 @@ namespace App.Core
 				stream.Read(bHeader, 0, 2);
 				if (bHeader[0] == (byte)0x49 && bHeader[1] == (byte)0x49)
 				{
-					stream.ByteOrder = IGByteOrder.IG_LITTLE_ENDIAN;
+					stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 				}
 				else if (bHeader[0] == (byte)0x4D && bHeader[1] == (byte)0x4D)
 				{
-					stream.ByteOrder = IGByteOrder.IG_BIG_ENDIAN;
+					stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 				}
 				else
 				{
@@ -349,7 +349,7 @@ namespace App.Core
 			m_makerNoteData = (byte[])dataArray;
 			// Parses within a separate stream over the note bytes, starting at 0, so prefix reads
 			// do not move the file stream.
-			EndianStream iData = EndianStream.Create(m_makerNoteData, 0, dataArray.Length, IGStreamAccess.Read);
+			EndianStream iData = EndianStream.OpenBuffer(m_makerNoteData, 0, dataArray.Length, IGStreamAccess.READ);
 
 			// set stream byte order to Tiff header byte order
 			iData.ByteOrder = iS_.ByteOrder;
@@ -382,9 +382,9 @@ namespace App.Core
 
 						// check for Byte order marker
 						if (sToken == (int)0x4949)
-							iData.ByteOrder = IGByteOrder.IG_LITTLE_ENDIAN;
+							iData.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 						else if (sToken == (int)0x4D4D)
-							iData.ByteOrder = IGByteOrder.IG_BIG_ENDIAN;
+							iData.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 						iData.ReadInt16();
 					}
@@ -412,7 +412,7 @@ namespace App.Core
 					m_prefix = iData.ReadBytes(m_headerRecord.PrefixLehgth);
 
 					// the offset is always stored in II byte order
-					iData.ByteOrder = IGByteOrder.IG_LITTLE_ENDIAN;
+					iData.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 					// next four bytes are offset offset to first Tiff header
 					try
 					{

@@ -70,7 +70,7 @@ namespace App.Core
 			{
 				this.RecordNumber=stream.ReadByte();
 				TagNumber=stream.ReadByte();
-				DataLength=stream.ReadShort();
+				DataLength=stream.ReadInt16();
 			}
 		}
 
@@ -79,109 +79,109 @@ namespace App.Core
 		/// </summary>
 		private static TagDescriptor[] tagDescriptors = new TagDescriptor[]
 			{
-				new TagDescriptor(1,0, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(1,5, ImGearNativeDataTypes.TypeChar,1024),
-				new TagDescriptor(1,20, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(1,22, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(1,30, ImGearNativeDataTypes.TypeChar,10),
-				new TagDescriptor(1,40, ImGearNativeDataTypes.TypeChar,8),
-				new TagDescriptor(1,50, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(1,60, ImGearNativeDataTypes.TypeChar,1),
-				new TagDescriptor(1,70, ImGearNativeDataTypes.TypeChar,8),
-				new TagDescriptor(1,80, ImGearNativeDataTypes.TypeChar,11),
-				new TagDescriptor(1,90, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(1,100, ImGearNativeDataTypes.TypeChar,80),
-				new TagDescriptor(1,120, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(1,122, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(2,0, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(2,3, ImGearNativeDataTypes.TypeChar,67),
-				new TagDescriptor(2,4, ImGearNativeDataTypes.TypeChar,68),
-				new TagDescriptor(2,5, ImGearNativeDataTypes.TypeChar,64),
-				new TagDescriptor(2,7, ImGearNativeDataTypes.TypeChar,64),
-				new TagDescriptor(2,8, ImGearNativeDataTypes.TypeChar,2),
-				new TagDescriptor(2,10, ImGearNativeDataTypes.TypeChar,1),
-				new TagDescriptor(2,12, ImGearNativeDataTypes.TypeChar,236),
-				new TagDescriptor(2,15, ImGearNativeDataTypes.TypeChar,3),
-				new TagDescriptor(2,20, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,22, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,25, ImGearNativeDataTypes.TypeChar,64),
-				new TagDescriptor(2,26, ImGearNativeDataTypes.TypeChar,3),
-				new TagDescriptor(2,27, ImGearNativeDataTypes.TypeChar,64),
-				new TagDescriptor(2,30, ImGearNativeDataTypes.TypeChar,8),
-				new TagDescriptor(2,35, ImGearNativeDataTypes.TypeChar,11),
-				new TagDescriptor(2,37, ImGearNativeDataTypes.TypeChar,8),
-				new TagDescriptor(2,38, ImGearNativeDataTypes.TypeChar,11),
-				new TagDescriptor(2,40, ImGearNativeDataTypes.TypeChar,256),
-				new TagDescriptor(2,42, ImGearNativeDataTypes.TypeChar,2),
-				new TagDescriptor(2,45, ImGearNativeDataTypes.TypeChar,10),
-				new TagDescriptor(2,47, ImGearNativeDataTypes.TypeChar,8),
-				new TagDescriptor(2,50, ImGearNativeDataTypes.TypeChar,8),
-				new TagDescriptor(2,55, ImGearNativeDataTypes.TypeChar,8),
-				new TagDescriptor(2,60, ImGearNativeDataTypes.TypeChar,11),
-				new TagDescriptor(2,62, ImGearNativeDataTypes.TypeChar,8),
-				new TagDescriptor(2,63, ImGearNativeDataTypes.TypeChar,11),
-				new TagDescriptor(2,65, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,70, ImGearNativeDataTypes.TypeChar,10),
-				new TagDescriptor(2,75, ImGearNativeDataTypes.TypeChar,1),
-				new TagDescriptor(2,80, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,85, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,90, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,92, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,95, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,100, ImGearNativeDataTypes.TypeChar,3),
-				new TagDescriptor(2,101, ImGearNativeDataTypes.TypeChar,64),
-				new TagDescriptor(2,103, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,105, ImGearNativeDataTypes.TypeChar,256),
-				new TagDescriptor(2,110, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,115, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,116, ImGearNativeDataTypes.TypeChar,128),
-				new TagDescriptor(2,118, ImGearNativeDataTypes.TypeChar,128),
-				new TagDescriptor(2,120, ImGearNativeDataTypes.TypeChar,2000),
-				new TagDescriptor(2,122, ImGearNativeDataTypes.TypeChar,32),
-				new TagDescriptor(2,125, ImGearNativeDataTypes.TypeUnknown,7360),
-				new TagDescriptor(2,130, ImGearNativeDataTypes.TypeChar,2),
-				new TagDescriptor(2,131, ImGearNativeDataTypes.TypeChar,1),
-				new TagDescriptor(2,135, ImGearNativeDataTypes.TypeChar,3),
-				new TagDescriptor(2,150, ImGearNativeDataTypes.TypeChar,2),
-				new TagDescriptor(2,151, ImGearNativeDataTypes.TypeChar,6),
-				new TagDescriptor(2,152, ImGearNativeDataTypes.TypeChar,2),
-				new TagDescriptor(2,153, ImGearNativeDataTypes.TypeChar,6),
-				new TagDescriptor(2,154, ImGearNativeDataTypes.TypeChar,64),
-				new TagDescriptor(2,200, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(2,201, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(2,202, ImGearNativeDataTypes.TypeUnknown,0),
-				new TagDescriptor(3,0, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(3,10, ImGearNativeDataTypes.TypeUnknown,16),
-				new TagDescriptor(3,20, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(3,30, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(3,40, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(3,50, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(3,55, ImGearNativeDataTypes.TypeByte,1),
-				new TagDescriptor(3,60, ImGearNativeDataTypes.TypeByte,2),
-				new TagDescriptor(3,64, ImGearNativeDataTypes.TypeByte,1),
-				new TagDescriptor(3,65, ImGearNativeDataTypes.TypeByte,4),
-				new TagDescriptor(3,66, ImGearNativeDataTypes.TypeUnknown,0),
-				new TagDescriptor(3,70, ImGearNativeDataTypes.TypeUnknown,0),
-				new TagDescriptor(3,80, ImGearNativeDataTypes.TypeUnknown,131072),
-				new TagDescriptor(3,84, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(3,85, ImGearNativeDataTypes.TypeUnknown,0),
-				new TagDescriptor(3,86, ImGearNativeDataTypes.TypeByte,1),
-				new TagDescriptor(3,90, ImGearNativeDataTypes.TypeByte,1),
-				new TagDescriptor(3,100, ImGearNativeDataTypes.TypeByte,1),
-				new TagDescriptor(3,102, ImGearNativeDataTypes.TypeByte,1),
-				new TagDescriptor(3,110, ImGearNativeDataTypes.TypeUnknown,4),
-				new TagDescriptor(3,120, ImGearNativeDataTypes.TypeByte,1),
-				new TagDescriptor(3,125, ImGearNativeDataTypes.TypeByte,0),
-				new TagDescriptor(3,130, ImGearNativeDataTypes.TypeByte,1),
-				new TagDescriptor(3,135, ImGearNativeDataTypes.TypeByte,0),
-				new TagDescriptor(3,140, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(3,145, ImGearNativeDataTypes.TypeShort,1),
-				new TagDescriptor(7,10, ImGearNativeDataTypes.TypeBool,1),
-				new TagDescriptor(7,20, ImGearNativeDataTypes.TypeVariable,0),
-				new TagDescriptor(7,90, ImGearNativeDataTypes.TypeVariable,0),
-				new TagDescriptor(7,95, ImGearNativeDataTypes.TypeVariable,0),
-				new TagDescriptor(8,10, ImGearNativeDataTypes.TypeUnknown,0),
-				new TagDescriptor(9,10, ImGearNativeDataTypes.TypeVariable,0)
+				new TagDescriptor(1,0, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(1,5, ImGearNativeDataTypes.STRING,1024),
+				new TagDescriptor(1,20, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(1,22, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(1,30, ImGearNativeDataTypes.STRING,10),
+				new TagDescriptor(1,40, ImGearNativeDataTypes.STRING,8),
+				new TagDescriptor(1,50, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(1,60, ImGearNativeDataTypes.STRING,1),
+				new TagDescriptor(1,70, ImGearNativeDataTypes.STRING,8),
+				new TagDescriptor(1,80, ImGearNativeDataTypes.STRING,11),
+				new TagDescriptor(1,90, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(1,100, ImGearNativeDataTypes.STRING,80),
+				new TagDescriptor(1,120, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(1,122, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(2,0, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(2,3, ImGearNativeDataTypes.STRING,67),
+				new TagDescriptor(2,4, ImGearNativeDataTypes.STRING,68),
+				new TagDescriptor(2,5, ImGearNativeDataTypes.STRING,64),
+				new TagDescriptor(2,7, ImGearNativeDataTypes.STRING,64),
+				new TagDescriptor(2,8, ImGearNativeDataTypes.STRING,2),
+				new TagDescriptor(2,10, ImGearNativeDataTypes.STRING,1),
+				new TagDescriptor(2,12, ImGearNativeDataTypes.STRING,236),
+				new TagDescriptor(2,15, ImGearNativeDataTypes.STRING,3),
+				new TagDescriptor(2,20, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,22, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,25, ImGearNativeDataTypes.STRING,64),
+				new TagDescriptor(2,26, ImGearNativeDataTypes.STRING,3),
+				new TagDescriptor(2,27, ImGearNativeDataTypes.STRING,64),
+				new TagDescriptor(2,30, ImGearNativeDataTypes.STRING,8),
+				new TagDescriptor(2,35, ImGearNativeDataTypes.STRING,11),
+				new TagDescriptor(2,37, ImGearNativeDataTypes.STRING,8),
+				new TagDescriptor(2,38, ImGearNativeDataTypes.STRING,11),
+				new TagDescriptor(2,40, ImGearNativeDataTypes.STRING,256),
+				new TagDescriptor(2,42, ImGearNativeDataTypes.STRING,2),
+				new TagDescriptor(2,45, ImGearNativeDataTypes.STRING,10),
+				new TagDescriptor(2,47, ImGearNativeDataTypes.STRING,8),
+				new TagDescriptor(2,50, ImGearNativeDataTypes.STRING,8),
+				new TagDescriptor(2,55, ImGearNativeDataTypes.STRING,8),
+				new TagDescriptor(2,60, ImGearNativeDataTypes.STRING,11),
+				new TagDescriptor(2,62, ImGearNativeDataTypes.STRING,8),
+				new TagDescriptor(2,63, ImGearNativeDataTypes.STRING,11),
+				new TagDescriptor(2,65, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,70, ImGearNativeDataTypes.STRING,10),
+				new TagDescriptor(2,75, ImGearNativeDataTypes.STRING,1),
+				new TagDescriptor(2,80, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,85, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,90, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,92, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,95, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,100, ImGearNativeDataTypes.STRING,3),
+				new TagDescriptor(2,101, ImGearNativeDataTypes.STRING,64),
+				new TagDescriptor(2,103, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,105, ImGearNativeDataTypes.STRING,256),
+				new TagDescriptor(2,110, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,115, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,116, ImGearNativeDataTypes.STRING,128),
+				new TagDescriptor(2,118, ImGearNativeDataTypes.STRING,128),
+				new TagDescriptor(2,120, ImGearNativeDataTypes.STRING,2000),
+				new TagDescriptor(2,122, ImGearNativeDataTypes.STRING,32),
+				new TagDescriptor(2,125, ImGearNativeDataTypes.UNKNOWN,7360),
+				new TagDescriptor(2,130, ImGearNativeDataTypes.STRING,2),
+				new TagDescriptor(2,131, ImGearNativeDataTypes.STRING,1),
+				new TagDescriptor(2,135, ImGearNativeDataTypes.STRING,3),
+				new TagDescriptor(2,150, ImGearNativeDataTypes.STRING,2),
+				new TagDescriptor(2,151, ImGearNativeDataTypes.STRING,6),
+				new TagDescriptor(2,152, ImGearNativeDataTypes.STRING,2),
+				new TagDescriptor(2,153, ImGearNativeDataTypes.STRING,6),
+				new TagDescriptor(2,154, ImGearNativeDataTypes.STRING,64),
+				new TagDescriptor(2,200, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(2,201, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(2,202, ImGearNativeDataTypes.UNKNOWN,0),
+				new TagDescriptor(3,0, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(3,10, ImGearNativeDataTypes.UNKNOWN,16),
+				new TagDescriptor(3,20, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(3,30, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(3,40, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(3,50, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(3,55, ImGearNativeDataTypes.UINT8,1),
+				new TagDescriptor(3,60, ImGearNativeDataTypes.UINT8,2),
+				new TagDescriptor(3,64, ImGearNativeDataTypes.UINT8,1),
+				new TagDescriptor(3,65, ImGearNativeDataTypes.UINT8,4),
+				new TagDescriptor(3,66, ImGearNativeDataTypes.UNKNOWN,0),
+				new TagDescriptor(3,70, ImGearNativeDataTypes.UNKNOWN,0),
+				new TagDescriptor(3,80, ImGearNativeDataTypes.UNKNOWN,131072),
+				new TagDescriptor(3,84, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(3,85, ImGearNativeDataTypes.UNKNOWN,0),
+				new TagDescriptor(3,86, ImGearNativeDataTypes.UINT8,1),
+				new TagDescriptor(3,90, ImGearNativeDataTypes.UINT8,1),
+				new TagDescriptor(3,100, ImGearNativeDataTypes.UINT8,1),
+				new TagDescriptor(3,102, ImGearNativeDataTypes.UINT8,1),
+				new TagDescriptor(3,110, ImGearNativeDataTypes.UNKNOWN,4),
+				new TagDescriptor(3,120, ImGearNativeDataTypes.UINT8,1),
+				new TagDescriptor(3,125, ImGearNativeDataTypes.UINT8,0),
+				new TagDescriptor(3,130, ImGearNativeDataTypes.UINT8,1),
+				new TagDescriptor(3,135, ImGearNativeDataTypes.UINT8,0),
+				new TagDescriptor(3,140, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(3,145, ImGearNativeDataTypes.INT16,1),
+				new TagDescriptor(7,10, ImGearNativeDataTypes.BOOL,1),
+				new TagDescriptor(7,20, ImGearNativeDataTypes.RAW_DATA,0),
+				new TagDescriptor(7,90, ImGearNativeDataTypes.RAW_DATA,0),
+				new TagDescriptor(7,95, ImGearNativeDataTypes.RAW_DATA,0),
+				new TagDescriptor(8,10, ImGearNativeDataTypes.UNKNOWN,0),
+				new TagDescriptor(9,10, ImGearNativeDataTypes.RAW_DATA,0)
 			};
 
 		private MetadataSerializer()
@@ -255,29 +255,29 @@ namespace App.Core
 		/// <returns>The data type.</returns>
 		private static ImGearNativeDataTypes GetTypeByLength(TagEntry rec)
 		{
-			ImGearNativeDataTypes ndt=ImGearNativeDataTypes.TypeUnknown;
+			ImGearNativeDataTypes ndt=ImGearNativeDataTypes.UNKNOWN;
 			// Data lengths 3 and above all map to Int, so a 3-byte record is read as one int
 			// padded to 4 bytes.
 			switch(rec.Data.Length)
 			{
 				case 1:
-					ndt=ImGearNativeDataTypes.TypeByte;
+					ndt=ImGearNativeDataTypes.UINT8;
 					break;
 
 				case 2:
-					ndt=ImGearNativeDataTypes.TypeShort;
+					ndt=ImGearNativeDataTypes.INT16;
 					break;
 
 				case 3:
-					ndt=ImGearNativeDataTypes.TypeInt;
+					ndt=ImGearNativeDataTypes.INT32;
 					break;
 
 				case 4:
-					ndt=ImGearNativeDataTypes.TypeInt;
+					ndt=ImGearNativeDataTypes.INT32;
 					break;
 
 				default:
-					ndt=ImGearNativeDataTypes.TypeInt;
+					ndt=ImGearNativeDataTypes.INT32;
 					break;
 			}
 			return ndt;
@@ -291,25 +291,25 @@ namespace App.Core
 		/// <returns></returns>
 		private static ImGearNativeDataTypes GetTypeByData(TagEntry rec, object data)
 		{
-			ImGearNativeDataTypes ndt=ImGearNativeDataTypes.TypeUnknown;
+			ImGearNativeDataTypes ndt=ImGearNativeDataTypes.UNKNOWN;
 
 			if(data is byte[] || data is sbyte[])
 			{
-				ndt=ImGearNativeDataTypes.TypeByte;
+				ndt=ImGearNativeDataTypes.UINT8;
 			}
 			else if(data is short[] || data is ushort[])
 			{
-				ndt=ImGearNativeDataTypes.TypeShort;
+				ndt=ImGearNativeDataTypes.INT16;
 			}
 			else if(data is int[] || data is uint[])
 			{
-				ndt=ImGearNativeDataTypes.TypeInt;
+				ndt=ImGearNativeDataTypes.INT32;
 			}
 			else 
 			{
 				// Only byte, short and int arrays (signed or unsigned) can be written for Variable
 				// tags. Any other data type throws.
-				ImGearException.ThrowError(ImGearErrorCodes.UNKNOWN_INGEAR_FAILURE);
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE);
 			}
 			
 			return ndt;
@@ -327,7 +327,7 @@ namespace App.Core
 			// If the record/tag pair is not in the table, the tag id becomes 999, the type
 			// Unknown, and the length the actual data length.
 			tagID=999;
-			type=ImGearNativeDataTypes.TypeUnknown;
+			type=ImGearNativeDataTypes.UNKNOWN;
 			length=rec.Data.Length;
 
 			for (int i=0; i < tagDescriptors.Length; i++)
@@ -359,7 +359,7 @@ namespace App.Core
 					break;
 
 				case 2:
-					format=ImGearMetadataFormats.IptcApplicationMetadata;
+					format=ImGearMetadataFormats.ImGearIPTC_APPLICATION;
 					break;
 
 				case 3:
@@ -397,22 +397,22 @@ namespace App.Core
 
 			switch (type)
 			{
-				case ImGearNativeDataTypes.TypeShort:
-				case ImGearNativeDataTypes.TypeWord:
+				case ImGearNativeDataTypes.INT16:
+				case ImGearNativeDataTypes.UINT16:
 						
 					// An odd byte count rounds up by one element. For example, 5 bytes give 3
 					// shorts, and 6 bytes give 2 ints under the Int case.
 					leftover=databuffer.Length%2==0?0:1;
-					data=ArrayHelper.ConvertToShortArray(databuffer.Length/2+leftover, databuffer, 0, IGByteOrder.IG_MSBFIRST);
+					data=ArrayResizer.a(databuffer.Length/2+leftover, databuffer, 0, IGByteOrder.BIG_ENDIAN);
 					break;
-				case ImGearNativeDataTypes.TypeInt:
+				case ImGearNativeDataTypes.INT32:
 					leftover=databuffer.Length%4==0?0:1;
-					data=ArrayHelper.ConvertToIntArray(databuffer.Length/4+leftover, databuffer, 0, IGByteOrder.IG_MSBFIRST);
+					data=ArrayResizer.ConvertToIntArray(databuffer.Length/4+leftover, databuffer, 0, IGByteOrder.BIG_ENDIAN);
 					break;
-				case ImGearNativeDataTypes.TypeChar:
+				case ImGearNativeDataTypes.STRING:
 					// Char tags are decoded as strings, while unknown and byte types keep the raw
 					// byte array.
-					data=PsdStringCodec.ConvertToString(databuffer.Length, databuffer, 0);
+					data=TextCodec.GetDefaultString(databuffer.Length, databuffer, 0);
 					break;
 				default:
 					// The raw buffer itself is stored in the leaf, not a copy.
@@ -432,10 +432,10 @@ namespace App.Core
 		/// <returns></returns>
 		public static ImGearMetadataTree ReadMetadata(EndianStream stream, ImGearMetadataFormats format, int tag)
 		{
-			IGByteOrder bsave= stream.GetByteOrder();
+			IGByteOrder bsave= stream.ByteOrder;
 			// NAA records are big-endian. The caller's byte order is restored in the finally block
 			// even when reading throws.
-			stream.SetByteOrder(IGByteOrder.IG_MSBFIRST);
+			stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 	
 			ImGearMetadataTree iptcRecord=null;
 			TagEntry iptcInformation = new TagEntry();
@@ -516,7 +516,7 @@ namespace App.Core
 
 						// Variable-typed tags take their type from the data size: 1 byte becomes
 						// Byte, 2 bytes become Short, and any other size becomes Int.
-						if (dataType == ImGearNativeDataTypes.TypeVariable)
+						if (dataType == ImGearNativeDataTypes.RAW_DATA)
 						{
 							dataType = GetTypeByLength(iptcInformation);
 						}
@@ -528,7 +528,7 @@ namespace App.Core
 			}
 			finally
 			{
-				stream.SetByteOrder(bsave);
+				stream.ByteOrder = bsave;
 			}
 
 			return iptcRecord;
@@ -563,7 +563,7 @@ namespace App.Core
 							recordInfo.Data=new byte[0];
 								
 							//Tag IPTC
-							databuffer=(byte[])ArrayHelper.CopyBuffer(databuffer, databuffer.Length+1);
+							databuffer=(byte[])ArrayResizer.Resize(databuffer, databuffer.Length+1);
 							databuffer[databuffer.Length-1]=IPTC_RECORD_START_TAG;
 							
 							//Tag Id
@@ -573,17 +573,17 @@ namespace App.Core
 							PrepareEntry(recordInfo,leaf.Data);
 
 							//Data Field
-							databuffer=(byte[])ArrayHelper.CopyBuffer(databuffer, databuffer.Length+4);
+							databuffer=(byte[])ArrayResizer.Resize(databuffer, databuffer.Length+4);
 							databuffer[databuffer.Length-4]=recordInfo.RecordNumber;
 							databuffer[databuffer.Length-3]=recordInfo.TagNumber;
 							// DataLength comes from setLeaf, and the extended length bytes are
 							// already at the start of rec.Data.
-							byte[] lengthBuf=ArrayHelper.ConvertFromShortArray(2, new short[1]{recordInfo.DataLength}, 0, IGByteOrder.IG_MSBFIRST) ;
+							byte[] lengthBuf=ArrayResizer.a(2, new short[1]{recordInfo.DataLength}, 0, IGByteOrder.BIG_ENDIAN) ;
 							databuffer[databuffer.Length-2]=lengthBuf[0];
 							databuffer[databuffer.Length-1]=lengthBuf[1];					
 								
 							//Data Buffer
-							databuffer=(byte[])ArrayHelper.CopyBuffer(databuffer, databuffer.Length+recordInfo.Data.Length);
+							databuffer=(byte[])ArrayResizer.Resize(databuffer, databuffer.Length+recordInfo.Data.Length);
 							for(int k=recordInfo.Data.Length-1, z=databuffer.Length-1;k >=0  ;k--,z--)
 							{
 								databuffer[z] = recordInfo.Data[k];
@@ -608,7 +608,7 @@ namespace App.Core
 			ImGearNativeDataTypes type;
 
 			LookupTag(rec, out tagID, out length, out type);
-			if (type == ImGearNativeDataTypes.TypeVariable)
+			if (type == ImGearNativeDataTypes.RAW_DATA)
 			{
 				type = GetTypeByData(rec, data);
 			}
@@ -625,22 +625,22 @@ namespace App.Core
 		private static void setLeaf(TagEntry rec, ImGearNativeDataTypes type, int numOfElements, object values)
 		{
 			byte[] buf = new byte[10];
-			IGByteOrder ss=IGByteOrder.IG_MSBFIRST;
+			IGByteOrder ss=IGByteOrder.BIG_ENDIAN;
 			
 			switch (type)
 			{
-				case ImGearNativeDataTypes.TypeShort:
-				case ImGearNativeDataTypes.TypeWord:
+				case ImGearNativeDataTypes.INT16:
+				case ImGearNativeDataTypes.UINT16:
 					short[] dsValue = (short[])values;
-					buf = ArrayHelper.ConvertFromShortArray(dsValue.Length*2, dsValue, 0, ss) ;
+					buf = ArrayResizer.a(dsValue.Length*2, dsValue, 0, ss) ;
 					break;
-				case ImGearNativeDataTypes.TypeInt:
+				case ImGearNativeDataTypes.INT32:
 				case ImGearNativeDataTypes.TypeInt24:
 					int[] num2=(int[])values;
-					buf = ArrayHelper.ConvertFromIntArray(num2.Length*4, num2, 0, ss) ;
+					buf = ArrayResizer.ConvertFromIntArray(num2.Length*4, num2, 0, ss) ;
 					break;
-				case ImGearNativeDataTypes.TypeChar:
-					buf=PsdStringCodec.ConvertFromString((string)values);
+				case ImGearNativeDataTypes.STRING:
+					buf=TextCodec.GetDefaultBytes((string)values);
 					break;
 				default:
 					buf=(byte[])values;
@@ -660,14 +660,14 @@ namespace App.Core
 				rec.DataLength = 1024;
 				// rec.Data is reset to empty before each record in BuildBuffer, so here it becomes
 				// exactly the 4 length bytes.
-				rec.Data=(byte[])ArrayHelper.CopyBuffer(rec.Data, 4);
-				byte[] buffer=ArrayHelper.ConvertFromIntArray(4,length, 0, ss) ;
+				rec.Data=(byte[])ArrayResizer.Resize(rec.Data, 4);
+				byte[] buffer=ArrayResizer.ConvertFromIntArray(4,length, 0, ss) ;
 				buffer.CopyTo(rec.Data, 0);
 			}
 
 			// The value bytes are appended after any extended length bytes already in rec.Data,
 			// filled in from the end backwards.
-			rec.Data=(byte[])ArrayHelper.CopyBuffer(rec.Data, rec.Data.Length+buf.Length);
+			rec.Data=(byte[])ArrayResizer.Resize(rec.Data, rec.Data.Length+buf.Length);
 
 			for(int i=buf.Length-1, j=rec.Data.Length-1;i >=0  ;i--,j--)
 			{
@@ -701,25 +701,25 @@ namespace App.Core
 			System.Enum[] tagitem = null;
 			switch (head.Child.Format)
 			{
-				case ImGearMetadataFormats.TIFFTags:
+				case ImGearMetadataFormats.TIF:
 					// A TIFF tag tree holds the IPTC tree directly under the RichTIFF IPTC tag.
-					ret = ((ImGearMetadataTree)(head.Child)).Children.GetTree(ImGearTIFTagIDs.RICHTIFFIPTC);
+					ret = ((ImGearMetadataTree)(head.Child)).Children.GetTree(ImGearTIFTagIDs.IPTC_NAA);
 					break;
 
 				case ImGearMetadataFormats.TIFFHeaderMetadata:
 					 
 					Enum[] tagarray1=new Enum[]{
-												   (ImGearTIFTagIDs)ImGearMetadataFormats.TIFFTags,
-												   ImGearTIFTagIDs.RICHTIFFIPTC
+												   (ImGearTIFTagIDs)ImGearMetadataFormats.TIF,
+												   ImGearTIFTagIDs.IPTC_NAA
 											   };
 					tagitem=tagarray1;
 					
 					ret = head.GetNode(tagitem) as ImGearMetadataTree ;
 					break;
 
-				case ImGearMetadataFormats.JPEG:
+				case ImGearMetadataFormats.JPG:
 					Enum[] tagarray2=new Enum[]{
-												ImGearJPEGTagIDs.APPLEVEL13, 
+												ImGearJPEGTagIDs.APP13, 
 												ImGearJPEGTagIDs.APPLEVELS2K, 
 												ImGearPHOTOSHOPTagIDs.IMAGEMETADATA	
 											   };
@@ -757,17 +757,17 @@ namespace App.Core
 			ImGearMetadataTree retmeta;
 			switch (head.Child.Format)
 			{
-				case ImGearMetadataFormats.TIFFTags:
+				case ImGearMetadataFormats.TIF:
 				case ImGearMetadataFormats.TIFFHeaderMetadata:
 					ImGearMetadataTree tagTree= null;
-					if (head.Child.Format == ImGearMetadataFormats.TIFFTags)
+					if (head.Child.Format == ImGearMetadataFormats.TIF)
 						tagTree = recMeta;
 					else
 					{
-						tagTree = recMeta.Children.GetTree(ImGearMetadataFormats.TIFFTags);
+						tagTree = recMeta.Children.GetTree(ImGearMetadataFormats.TIF);
 						if(tagTree ==null)
 						{
-							tagTree= new ImGearMetadataTree(ImGearMetadataFormats.TIFFTags,(int)ImGearMetadataFormats.TIFFTags);
+							tagTree= new ImGearMetadataTree(ImGearMetadataFormats.TIF,(int)ImGearMetadataFormats.TIF);
 							recMeta.Children.Add(tagTree);
 						}
 					}
@@ -776,7 +776,7 @@ namespace App.Core
 						// Any old IPTC copy is removed, both the RichTIFF tag and the Photoshop
 						// resource inside ImageSourceData. This keeps two differing copies from
 						// remaining.
-						tagTree.Children.Remove((int)ImGearTIFTagIDs.RICHTIFFIPTC);
+						tagTree.Children.Remove((int)ImGearTIFTagIDs.IPTC_NAA);
 						childrenTreeNode = tagTree.Children.GetTree(ImGearTIFTagIDs.IMAGESOURCEDATA);
 						if(childrenTreeNode != null)
 							childrenTreeNode.Children.Remove((int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);
@@ -785,14 +785,14 @@ namespace App.Core
 							tagTree.Children.Add(tree);
 							// The tree is retagged so that FindMetadataTree finds it through the
 							// RichTIFF IPTC tag.
-							tree.Format=ImGearMetadataFormats.TIFFTags;
-							tree.Tag=(int)ImGearTIFTagIDs.RICHTIFFIPTC;
+							tree.Format=ImGearMetadataFormats.TIF;
+							tree.Tag=(int)ImGearTIFTagIDs.IPTC_NAA;
 						}
 					}
 					break;
 
-				case ImGearMetadataFormats.JPEG:
-						tagitem=new Enum[]{ImGearJPEGTagIDs.APPLEVEL13, ImGearJPEGTagIDs.APPLEVELS2K};
+				case ImGearMetadataFormats.JPG:
+						tagitem=new Enum[]{ImGearJPEGTagIDs.APP13, ImGearJPEGTagIDs.APPLEVELS2K};
 						ImGearMetadataTree photoShopRes = recMeta.Children.GetTree(tagitem);
 						if (photoShopRes != null)
 							photoShopRes.Children.Remove((int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);
@@ -800,21 +800,21 @@ namespace App.Core
 						{
 							if(photoShopRes==null)
 							{
-								retmeta=recMeta.AddChild(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPEG, ImGearJPEGTagIDs.APPLEVEL13)});
+								retmeta=recMeta.AddChild(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPG, ImGearJPEGTagIDs.APP13)});
 								// A new APP13 segment gets the Photoshop 3.0 signature leaf,
 								// null-terminated, before its resource subtree is added.
 								retmeta.Children.Remove((int)ImGearPHOTOSHOPTagIDs.PHOTOSHOP3);
-								retmeta.Children.AddOrdered(new ImGearMetadataLeaf(ImGearMetadataFormats.JPEG, (int)ImGearPHOTOSHOPTagIDs.PHOTOSHOP3, "Photoshop 3.0" + (char)0, ImGearNativeDataTypes.TypeChar, false));
-								photoShopRes = retmeta.AddChild(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPEG, ImGearJPEGTagIDs.APPLEVELS2K)});
+								retmeta.Children.AddOrdered(new ImGearMetadataLeaf(ImGearMetadataFormats.JPG, (int)ImGearPHOTOSHOPTagIDs.PHOTOSHOP3, "Photoshop 3.0" + (char)0, ImGearNativeDataTypes.STRING, false));
+								photoShopRes = retmeta.AddChild(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPG, ImGearJPEGTagIDs.APPLEVELS2K)});
 							}
 
-							ImGearMetadataTree photoshopMetaData = new ImGearMetadataTree(ImGearMetadataFormats.Photoshop,(int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);
+							ImGearMetadataTree photoshopMetaData = new ImGearMetadataTree(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,(int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);
 							// AddOrdered keeps the resource block ordered by tag. The IPTC tree is
 							// added under a fresh image-metadata node, and its tag matches that of
 							// the node.
 							photoShopRes.Children.AddOrdered(photoshopMetaData);
 							photoshopMetaData.Children.Add(tree);
-							tree.Format=ImGearMetadataFormats.Photoshop;
+							tree.Format=ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP;
 							tree.Tag=(int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA;
 						}
 					break;

@@ -76,7 +76,7 @@ namespace App.Core
 			{
 				get
 				{
-					return ImageGear.Formats.ImGearCompressions.COMP_PNG_DEFLATE;
+					return ImageGear.Formats.ImGearCompressions.DEFLATE;
 				}
 			}
 
@@ -144,24 +144,24 @@ namespace App.Core
 				long start = 0L;
 				long bytesRead = 0L;
 				position = ios.Position;
-				ImageGear.Core.IGByteOrder order = ios.a();
-				ios.a(ImageGear.Core.IGByteOrder.MSB);
+				ImageGear.Core.IGByteOrder order = ios.ByteOrder;
+				ios.ByteOrder = ImageGear.Core.IGByteOrder.BIG_ENDIAN;
 				if (dwPosInChunk == dwCurChunkSize)
 				{
-					chunkLength = ios.b9();
-					typeBytes = ios.c(4);
-					type = (typeBytes != null) ? PsdStringCodec.a(4, typeBytes, 0) : "";
+					chunkLength = ios.ReadInt32();
+					typeBytes = ios.ReadBytes(4);
+					type = (typeBytes != null) ? TextCodec.GetDefaultString(4, typeBytes, 0) : "";
 					while (type == idat && chunkLength == 0L)
 					{
-						ios.b9();
+						ios.ReadInt32();
 						position = ios.Position;
-						chunkLength = ios.b9();
-						typeBytes = ios.c(4);
-						type = (typeBytes != null) ? PsdStringCodec.a(4, typeBytes, 0) : "";
+						chunkLength = ios.ReadInt32();
+						typeBytes = ios.ReadBytes(4);
+						type = (typeBytes != null) ? TextCodec.GetDefaultString(4, typeBytes, 0) : "";
 					}
 					if (type != idat || chunkLength < 0L)
 					{
-						ios.Seek(position, ImageGear.Core.IGSeekOrigin.Begin);
+						ios.Seek(position, ImageGear.Core.IGSeekOrigin.BEGIN);
 						return false;
 					}
 					dwPosInChunk = 0L;
@@ -178,12 +178,12 @@ namespace App.Core
 					dwPosInChunk += bytesRead;
 					if (dwPosInChunk >= dwCurChunkSize)
 					{
-						ios.b9();
+						ios.ReadInt32();
 						dwCurChunkSize = 0L;
 						dwPosInChunk = 0L;
 					}
 				}
-				ios.a(order);
+				ios.ByteOrder = order;
 				return bytesRead != 0L;
 			}
 
@@ -258,13 +258,13 @@ namespace App.Core
 
 		private static int WriteChunk(EndianStream ios_Img, byte[] ctype, byte[] chunk_data, int offset, int length, int crc)
 		{
-			ios_Img.be(length);
+			ios_Img.WriteInt32(length);
 			ios_Img.Write(ctype, 0, 4);
 			if (chunk_data != null)
 			{
 				ios_Img.Write(chunk_data, offset, length);
 			}
-			ios_Img.be(crc);
+			ios_Img.WriteInt32(crc);
 			return 0;
 		}
 
@@ -342,7 +342,7 @@ namespace App.Core
 				if (bKeepAlpha)
 				{
 					num3 = 4;
-					value = ImageGear.Core.ImGearColorSpaceIDs.RGBwithAlpha;
+					value = ImageGear.Core.ImGearColorSpaceIDs.RGBA;
 				}
 				else
 				{
@@ -391,7 +391,7 @@ namespace App.Core
 				}
 				if (container.a.PNG_hdr.color_type == IGPNGColorFormat.PNG_CT_GRAY)
 				{
-					colorspace = new ImageGear.Core.ImGearColorSpace(ImageGear.Core.ImGearColorSpaceIDs.BlackIsZero);
+					colorspace = new ImageGear.Core.ImGearColorSpace(ImageGear.Core.ImGearColorSpaceIDs.Grayscale);
 				}
 				else
 				{
@@ -403,12 +403,12 @@ namespace App.Core
 				if (bKeepAlpha)
 				{
 					num3 = 2;
-					value = ImageGear.Core.ImGearColorSpaceIDs.BlackIsZeroWithAlpha;
+					value = ImageGear.Core.ImGearColorSpaceIDs.GyA;
 				}
 				else
 				{
 					num3 = 1;
-					value = ImageGear.Core.ImGearColorSpaceIDs.BlackIsZero;
+					value = ImageGear.Core.ImGearColorSpaceIDs.Grayscale;
 				}
 				array = new int[num3];
 				for (int j = 0; j < num3; j++)
@@ -420,19 +420,19 @@ namespace App.Core
 			}
 			if (array != null)
 			{
-				result = new ImageGear.Core.ImGearRasterPage(container.a.PNG_hdr.width, container.a.PNG_hdr.height, colorspace, array, packedIn0: false);
+				result = new ImageGear.Core.ImGearRasterPage(container.a.PNG_hdr.width, container.a.PNG_hdr.height, colorspace, array, allocatePixels: false);
 				result.DIB.ImageResolution = container.a.res;
 				if (container.a.PNG_hdr.color_type == IGPNGColorFormat.PNG_CT_PALETTE)
 				{
-					int num4 = FindTransparentIndex(header.a());
-					if (header.a() != null && num4 >= 0 && num4 < header.a().Length)
+					int num4 = FindTransparentIndex(header.Metadata);
+					if (header.Metadata != null && num4 >= 0 && num4 < header.Metadata.Length)
 					{
-						result.Transparency = new ImageGear.Core.ImGearTransparency(header.a()[num4].Red, header.a()[num4].Green, header.a()[num4].Blue);
+						result.Transparency = new ImageGear.Core.ImGearTransparency(header.Metadata[num4].Red, header.Metadata[num4].Green, header.Metadata[num4].Blue);
 					}
 				}
 				else if (container.a.PNG_hdr.color_type == IGPNGColorFormat.PNG_CT_GRAY)
 				{
-					ImageGear.Core.ImGearMetadataLeaf imGearMetadataLeaf = header.a().Children.LookUp(ImGearPNGTagIDs.PNG_Tag_tRNS) as ImageGear.Core.ImGearMetadataLeaf;
+					ImageGear.Core.ImGearMetadataLeaf imGearMetadataLeaf = header.Metadata.Children.LookUp(ImGearPNGTagIDs.PNG_Tag_tRNS) as ImageGear.Core.ImGearMetadataLeaf;
 					if (imGearMetadataLeaf != null && imGearMetadataLeaf.Data is short)
 					{
 						byte iVal = ScaleToByte((short)imGearMetadataLeaf.Data, array[0]);
@@ -441,7 +441,7 @@ namespace App.Core
 				}
 				else if (container.a.PNG_hdr.color_type == IGPNGColorFormat.PNG_CT_COLOR)
 				{
-					ImageGear.Core.ImGearMetadataLeaf imGearMetadataLeaf2 = header.a().Children.LookUp(ImGearPNGTagIDs.PNG_Tag_tRNS) as ImageGear.Core.ImGearMetadataLeaf;
+					ImageGear.Core.ImGearMetadataLeaf imGearMetadataLeaf2 = header.Metadata.Children.LookUp(ImGearPNGTagIDs.PNG_Tag_tRNS) as ImageGear.Core.ImGearMetadataLeaf;
 					if (imGearMetadataLeaf2 != null)
 					{
 						System.Array array2 = (System.Array)imGearMetadataLeaf2.Data;
@@ -454,8 +454,8 @@ namespace App.Core
 						}
 					}
 				}
-				result.Metadata.Child = header.a();
-				byte[] array3 = GetIccProfile(header.a());
+				result.Metadata.Child = header.Metadata;
+				byte[] array3 = GetIccProfile(header.Metadata);
 				if (array3 != null)
 				{
 					try
@@ -464,7 +464,7 @@ namespace App.Core
 					}
 					catch (System.Exception ex)
 					{
-						ImageGear.Core.ImGearWarning.a(ImageGear.Core.ImGearErrorCodes.ImGearErrorCorruptedImageWarning, ex.Message);
+						ImageGear.Core.ImGearWarning.Warning(ImageGear.Core.ImGearErrorCodes.CANT_READ_PIXELS, ex.Message);
 					}
 				}
 			}
@@ -474,10 +474,10 @@ namespace App.Core
 		private byte[] GetIccProfile(ImageGear.Core.ImGearMetadataTree metadata)
 		{
 			byte[] result = null;
-			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = metadata.Children.a(ImGearPNGTagIDs.PNG_Tag_iCCP);
+			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = (metadata.Children.LookUp(ImGearPNGTagIDs.ICC_PROFILE) as ImGearMetadataTree);
 			if (imGearMetadataTree != null)
 			{
-				ImageGear.Core.ImGearMetadataLeaf imGearMetadataLeaf = imGearMetadataTree.Children.a(ImGearPNGTagIDs.PNG_Tag_iCCP_Data);
+				ImageGear.Core.ImGearMetadataLeaf imGearMetadataLeaf = (imGearMetadataTree.Children.LookUp(ImGearPNGTagIDs.ICCP_DATA) as ImGearMetadataLeaf);
 				if (imGearMetadataLeaf != null && imGearMetadataLeaf.Data is System.Array)
 				{
 					result = (byte[])((byte[])imGearMetadataLeaf.Data).Clone();
@@ -547,7 +547,7 @@ namespace App.Core
 				int num = 1 << container.a.PNG_hdr.bit_depth;
 				ImageGear.Core.ImGearRGBQuad[] array2 = new ImageGear.Core.ImGearRGBQuad[num];
 				System.Array.Copy(array, 0, array2, 0, num);
-				((FormatInfoBase)container).a(array2);
+				((FormatInfoBase)container).Palette = array2;
 			}
 			return container;
 		}
@@ -569,14 +569,14 @@ namespace App.Core
 			png.res.XDenominator = 1;
 			png.res.YNumerator = 0;
 			png.res.YDenominator = 1;
-			png.res.Units = ImageGear.Core.ImGearResolutionUnits.PixelsPerInch;
+			png.res.Units = ImageGear.Core.ImGearResolutionUnits.INCHES;
 		}
 
 		private void ReadChunks(EndianStream stream, ref PngReadContainer innerHeader, ref AT_PNG_CHUNKS png, ImageGear.Core.ImGearRGBQuad[] array)
 		{
-			ImageGear.Core.IGByteOrder iGByteOrder = stream.a();
-			stream.a(ImageGear.Core.IGByteOrder.MSB);
-			stream.Seek(8L, ImageGear.Core.IGSeekOrigin.Current);
+			ImageGear.Core.IGByteOrder iGByteOrder = stream.ByteOrder;
+			stream.ByteOrder = ImageGear.Core.IGByteOrder.BIG_ENDIAN;
+			stream.Seek(8L, ImageGear.Core.IGSeekOrigin.CURRENT);
 			png.PNG_Img_Offset = 0;
 			byte[] array2 = new byte[5];
 			int length;
@@ -586,20 +586,20 @@ namespace App.Core
 			long position;
 			int num = 0;
 			string text = "";
-			((FormatInfoBase)innerHeader).a(new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 14));
-			png.Metadata = ((FormatInfoBase)innerHeader).a();
+			((FormatInfoBase)innerHeader).Metadata = new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 14);
+			png.Metadata = ((FormatInfoBase)innerHeader).Metadata;
 			try
 			{
 				do
 				{
 					position = stream.Position;
-					length = stream.b9();
-					array2 = stream.c(4);
+					length = stream.ReadInt32();
+					array2 = stream.ReadBytes(4);
 					if (array2.GetLength(0) != 4)
 					{
 						continue;
 					}
-					text = PsdStringCodec.a(4, array2, 0);
+					text = TextCodec.GetDefaultString(4, array2, 0);
 					if (!IsChunkDataAvailable(stream, length))
 					{
 						break;
@@ -607,8 +607,8 @@ namespace App.Core
 					if (text == "IDAT")
 					{
 						array3 = null;
-						stream.Seek(length, ImageGear.Core.IGSeekOrigin.Current);
-						crc = stream.b9();
+						stream.Seek(length, ImageGear.Core.IGSeekOrigin.CURRENT);
+						crc = stream.ReadInt32();
 						if (png.PNG_Img_Offset == 0)
 						{
 							png.PNG_Img_Offset = (int)position;
@@ -621,10 +621,10 @@ namespace App.Core
 					else
 					{
 						array3 = new byte[length + 2];
-						ArrayHelper.a(array3, (byte)0);
+						ArrayResizer.a(array3, 0, array3.Length, (byte)0);
 						num = (int)stream.Position;
 						stream.Read(array3, 0, length);
-						crc = stream.b9();
+						crc = stream.ReadInt32();
 						switch (text)
 						{
 						case "IHDR":
@@ -735,7 +735,7 @@ namespace App.Core
 			catch (System.IO.EndOfStreamException)
 			{
 			}
-			stream.a(iGByteOrder);
+			stream.ByteOrder = iGByteOrder;
 		}
 
 		private static bool IsChunkDataAvailable(EndianStream stream, int length)
@@ -749,17 +749,17 @@ namespace App.Core
 				return true;
 			}
 			long start = stream.Position;
-			stream.Seek(start + length - 1, ImageGear.Core.IGSeekOrigin.Begin);
+			stream.Seek(start + length - 1, ImageGear.Core.IGSeekOrigin.BEGIN);
 			int last = stream.ReadByte();
-			stream.Seek(start, ImageGear.Core.IGSeekOrigin.Begin);
+			stream.Seek(start, ImageGear.Core.IGSeekOrigin.BEGIN);
 			return last >= 0;
 		}
 
 		private ImageGear.Core.ImGearMetadataTree ReadHeaderChunk(EndianStream file, ref PNGIMAGEHEADER hdr, byte[] rgPngData, int dwByteCnt, bool bReadMetaData)
 		{
 			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = null;
-			hdr.width = BinaryValueHelper.a(rgPngData, 0, ImageGear.Core.IGByteOrder.MSB);
-			hdr.height = BinaryValueHelper.a(rgPngData, 4, ImageGear.Core.IGByteOrder.MSB);
+			hdr.width = ByteConverter.ReadInt32(rgPngData, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
+			hdr.height = ByteConverter.ReadInt32(rgPngData, 4, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 			hdr.bit_depth = rgPngData[8];
 			hdr.color_type = (IGPNGColorFormat)rgPngData[9];
 			hdr.comp_type = rgPngData[10];
@@ -768,13 +768,13 @@ namespace App.Core
 			if (bReadMetaData)
 			{
 				imGearMetadataTree = new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 1229472850);
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789684, hdr.width, ImageGear.Formats.ImGearNativeDataTypes.DWORD, groupID: true));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789685, hdr.height, ImageGear.Formats.ImGearNativeDataTypes.DWORD, groupID: true));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789686, hdr.bit_depth, ImageGear.Formats.ImGearNativeDataTypes.BYTE, groupID: true));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789687, hdr.color_type, ImageGear.Formats.ImGearNativeDataTypes.BYTE, groupID: true));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789688, hdr.comp_type, ImageGear.Formats.ImGearNativeDataTypes.BYTE, groupID: true));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789689, hdr.filter_type, ImageGear.Formats.ImGearNativeDataTypes.BYTE, groupID: true));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789690, hdr.interlace_type, ImageGear.Formats.ImGearNativeDataTypes.BYTE, groupID: true));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789684, hdr.width, ImageGear.Formats.ImGearNativeDataTypes.UINT32, ignoredOnSave: true));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789685, hdr.height, ImageGear.Formats.ImGearNativeDataTypes.UINT32, ignoredOnSave: true));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789686, hdr.bit_depth, ImageGear.Formats.ImGearNativeDataTypes.UINT8, ignoredOnSave: true));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789687, hdr.color_type, ImageGear.Formats.ImGearNativeDataTypes.UINT8, ignoredOnSave: true));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789688, hdr.comp_type, ImageGear.Formats.ImGearNativeDataTypes.UINT8, ignoredOnSave: true));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789689, hdr.filter_type, ImageGear.Formats.ImGearNativeDataTypes.UINT8, ignoredOnSave: true));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789690, hdr.interlace_type, ImageGear.Formats.ImGearNativeDataTypes.UINT8, ignoredOnSave: true));
 			}
 			return imGearMetadataTree;
 		}
@@ -846,18 +846,18 @@ namespace App.Core
 
 		private ImageGear.Core.ImGearMetadataTree ReadPhysChunk(EndianStream buff, ref PNGPHYDIM image_res, ref ImageGear.Core.ImGearResolution res, byte[] rgPngData, int dwByteCnt)
 		{
-			image_res.xres = BinaryValueHelper.a(rgPngData, 0, ImageGear.Core.IGByteOrder.MSB);
-			image_res.yres = BinaryValueHelper.a(rgPngData, 4, ImageGear.Core.IGByteOrder.MSB);
+			image_res.xres = ByteConverter.ReadInt32(rgPngData, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
+			image_res.yres = ByteConverter.ReadInt32(rgPngData, 4, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 			image_res.units = rgPngData[8];
 			res.XNumerator = image_res.xres;
 			res.XDenominator = 1;
 			res.YNumerator = image_res.yres;
 			res.YDenominator = 1;
-			res.Units = ((image_res.units == 1) ? ImageGear.Core.ImGearResolutionUnits.PixelsPerCentimeter : ImageGear.Core.ImGearResolutionUnits.PixelsPerInch);
+			res.Units = ((image_res.units == 1) ? ImageGear.Core.ImGearResolutionUnits.CENTIMETERS : ImageGear.Core.ImGearResolutionUnits.INCHES);
 			ImageGear.Core.ImGearMetadataTree imGearMetadataTree = new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789683);
-			imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789691, image_res.xres, ImageGear.Formats.ImGearNativeDataTypes.DWORD, groupID: false));
-			imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789692, image_res.yres, ImageGear.Formats.ImGearNativeDataTypes.DWORD, groupID: false));
-			imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789693, image_res.units, ImageGear.Formats.ImGearNativeDataTypes.BYTE, groupID: false));
+			imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789691, image_res.xres, ImageGear.Formats.ImGearNativeDataTypes.UINT32, ignoredOnSave: false));
+			imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789692, image_res.yres, ImageGear.Formats.ImGearNativeDataTypes.UINT32, ignoredOnSave: false));
+			imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789693, image_res.units, ImageGear.Formats.ImGearNativeDataTypes.UINT8, ignoredOnSave: false));
 			return imGearMetadataTree;
 		}
 
@@ -869,10 +869,10 @@ namespace App.Core
 
 		private void DecodePalette(EndianStream file, ImageGear.Core.ImGearRGBQuad[] RGBQuadarray, int Bit_Depth, int buffer_ptr_size, byte[] stream_buffer, int chunkCrc)
 		{
-			file.a(ImageGear.Core.IGByteOrder.MSB);
+			file.ByteOrder = ImageGear.Core.IGByteOrder.BIG_ENDIAN;
 			int[] crcTable = new int[256];
 			BuildCrcTable(crcTable);
-			int crc = UpdateCrc(-1, PsdStringCodec.c("PLTE"), 4, crcTable);
+			int crc = UpdateCrc(-1, TextCodec.GetDefaultBytes("PLTE"), 4, crcTable);
 			crc = UpdateCrc(crc, stream_buffer, buffer_ptr_size, crcTable);
 			FinalizeCrc(crc);
 			ClearPalette(RGBQuadarray);
@@ -941,10 +941,10 @@ namespace App.Core
 				{
 					break;
 				}
-				short value = BinaryValueHelper.a(array, 0, ImageGear.Core.IGByteOrder.MSB);
+				short value = ByteConverter.ReadInt16(array, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 				if (png.bReadMetaData)
 				{
-					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1951551059, value, ImageGear.Formats.ImGearNativeDataTypes.WORD, groupID: false));
+					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1951551059, value, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 				}
 				break;
 			}
@@ -953,16 +953,16 @@ namespace App.Core
 				{
 					break;
 				}
-				array2 = ArrayHelper.a(3, array, 0, ImageGear.Core.IGByteOrder.MSB);
+				array2 = ArrayResizer.a(3, array, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 				if (png.bReadMetaData)
 				{
-					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1951551059, array2, ImageGear.Formats.ImGearNativeDataTypes.WORDARRAY, groupID: false));
+					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1951551059, array2, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 				}
 				break;
 			default:
 				if (png.bReadMetaData)
 				{
-					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1951551059, array, ImageGear.Formats.ImGearNativeDataTypes.WORDARRAY, groupID: false));
+					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1951551059, array, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 				}
 				break;
 			}
@@ -975,21 +975,21 @@ namespace App.Core
 			{
 				return;
 			}
-			num = BinaryValueHelper.a(rgPngData, 0, ImageGear.Core.IGByteOrder.MSB);
+			num = ByteConverter.ReadInt32(rgPngData, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 			if (png.bReadMetaData)
 			{
-				png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1732332865, num, ImageGear.Formats.ImGearNativeDataTypes.DWORD, groupID: false));
+				png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1732332865, num, ImageGear.Formats.ImGearNativeDataTypes.UINT32, ignoredOnSave: false));
 			}
 		}
 
 		private void ReadChromaticityPair(ref byte[] buffer, ref int dwrPtr, ImageGear.Core.ImGearMetadataTree png_chrm)
 		{
-			ImageGear.Core.IGByteOrder order = ImageGear.Core.IGByteOrder.MSB;
-			int value = BinaryValueHelper.a(buffer, dwrPtr, order);
-			png_chrm.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789700, value, ImageGear.Formats.ImGearNativeDataTypes.DWORD, groupID: false));
+			ImageGear.Core.IGByteOrder order = ImageGear.Core.IGByteOrder.BIG_ENDIAN;
+			int value = ByteConverter.ReadInt32(buffer, dwrPtr, order);
+			png_chrm.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789700, value, ImageGear.Formats.ImGearNativeDataTypes.UINT32, ignoredOnSave: false));
 			dwrPtr += 4;
-			value = BinaryValueHelper.a(buffer, dwrPtr, order);
-			png_chrm.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789701, value, ImageGear.Formats.ImGearNativeDataTypes.DWORD, groupID: false));
+			value = ByteConverter.ReadInt32(buffer, dwrPtr, order);
+			png_chrm.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789701, value, ImageGear.Formats.ImGearNativeDataTypes.UINT32, ignoredOnSave: false));
 			dwrPtr += 4;
 		}
 
@@ -1036,7 +1036,7 @@ namespace App.Core
 		{
 			if (png.bReadMetaData)
 			{
-				png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1934772034, rgPngData[0], ImageGear.Formats.ImGearNativeDataTypes.CHAR, groupID: false));
+				png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1934772034, rgPngData[0], ImageGear.Formats.ImGearNativeDataTypes.INT8, ignoredOnSave: false));
 			}
 		}
 
@@ -1050,16 +1050,16 @@ namespace App.Core
 				{
 				}
 				imGearMetadataTree = new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 1766015824);
-				string text = PsdStringCodec.a(dwDataLen2, rgPngData, 0);
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789694, text, ImageGear.Formats.ImGearNativeDataTypes.CHARARRAY, groupID: false));
+				string text = TextCodec.GetDefaultString(dwDataLen2, rgPngData, 0);
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789694, text, ImageGear.Formats.ImGearNativeDataTypes.STRING, ignoredOnSave: false));
 				byte[] outbuf = null;
 				int outnbytes = 0;
-				EndianStream stream2 = EndianStream.a(rgPngData, dwDataLen2 + 2, dwDataLen - dwDataLen2, ImageGear.Core.IGStreamAccess.Read);
+				EndianStream stream2 = EndianStream.OpenBuffer(rgPngData, dwDataLen2 + 2, dwDataLen - dwDataLen2, ImageGear.Core.IGStreamAccess.READ);
 				Inflate(stream2, 0, dwDataLen - dwDataLen2 - 2, ref outbuf, ref outnbytes);
 				if (outbuf != null)
 				{
-					outbuf = (byte[])ArrayHelper.a(outbuf, outbuf.Length - 2);
-					imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789695, outbuf, ImageGear.Formats.ImGearNativeDataTypes.WORDARRAY, groupID: false));
+					outbuf = (byte[])ArrayResizer.Resize(outbuf, outbuf.Length - 2);
+					imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789695, outbuf, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 				}
 			}
 			if (png.bReadMetaData)
@@ -1074,10 +1074,10 @@ namespace App.Core
 			{
 			case IGPNGColorFormat.PNG_CT_GRAY:
 			case IGPNGColorFormat.PNG_CT_GRAY_ALPHA:
-				png.PNG_bkgd.RGBColor_r0 = (0xFFFF & BinaryValueHelper.a(rgPngData, 0, ImageGear.Core.IGByteOrder.MSB));
+				png.PNG_bkgd.RGBColor_r0 = (0xFFFF & ByteConverter.ReadInt16(rgPngData, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN));
 				if (png.bReadMetaData)
 				{
-					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1649100612, png.PNG_bkgd.RGBColor_r0, ImageGear.Formats.ImGearNativeDataTypes.SHORT, groupID: false));
+					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1649100612, png.PNG_bkgd.RGBColor_r0, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 				}
 				break;
 			case IGPNGColorFormat.PNG_CT_COLOR:
@@ -1087,7 +1087,7 @@ namespace App.Core
 				{
 					break;
 				}
-				short[] array = ArrayHelper.a(3, rgPngData, 0, ImageGear.Core.IGByteOrder.MSB);
+				short[] array = ArrayResizer.a(3, rgPngData, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 				int[] value = new int[3]
 				{
 					0xFFFF & array[0],
@@ -1099,7 +1099,7 @@ namespace App.Core
 				png.PNG_bkgd.RGBColor_b2 = value[2];
 				if (png.bReadMetaData)
 				{
-					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1649100612, value, ImageGear.Formats.ImGearNativeDataTypes.WORDARRAY, groupID: false));
+					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1649100612, value, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 				}
 				break;
 			}
@@ -1107,7 +1107,7 @@ namespace App.Core
 				png.PNG_bkgd.PalIndex = rgPngData[0];
 				if (png.bReadMetaData)
 				{
-					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1649100612, (int)png.PNG_bkgd.PalIndex, ImageGear.Formats.ImGearNativeDataTypes.SHORT, groupID: false));
+					png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1649100612, (int)png.PNG_bkgd.PalIndex, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 				}
 				break;
 			}
@@ -1119,7 +1119,7 @@ namespace App.Core
 			System.Array.Copy(rgPngData, 0, array, 0, array.Length);
 			if (png.bReadMetaData)
 			{
-				png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1933723988, array, ImageGear.Formats.ImGearNativeDataTypes.WORDARRAY, groupID: false));
+				png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1933723988, array, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 			}
 		}
 
@@ -1137,13 +1137,13 @@ namespace App.Core
 			if (dwDataLen >= 7)
 			{
 				imGearMetadataTree = new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 1950960965);
-				short year = BinaryValueHelper.a(rgPngData, 0, ImageGear.Core.IGByteOrder.MSB);
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789722, year, ImageGear.Formats.ImGearNativeDataTypes.WORD, groupID: false));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789723, rgPngData[2], ImageGear.Formats.ImGearNativeDataTypes.WORD, groupID: false));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789724, rgPngData[3], ImageGear.Formats.ImGearNativeDataTypes.WORD, groupID: false));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789725, rgPngData[4], ImageGear.Formats.ImGearNativeDataTypes.WORD, groupID: false));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789726, rgPngData[5], ImageGear.Formats.ImGearNativeDataTypes.WORD, groupID: false));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789727, rgPngData[6], ImageGear.Formats.ImGearNativeDataTypes.WORD, groupID: false));
+				short year = ByteConverter.ReadInt16(rgPngData, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789722, year, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789723, rgPngData[2], ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789724, rgPngData[3], ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789725, rgPngData[4], ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789726, rgPngData[5], ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789727, rgPngData[6], ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 				if (png.bReadMetaData)
 				{
 					png.Metadata.Children.Add(imGearMetadataTree);
@@ -1155,7 +1155,7 @@ namespace App.Core
 		{
 			byte[] array = new byte[80];
 			int num = 0;
-			ArrayHelper.a(array, (byte)0);
+			ArrayResizer.a(array, 0, array.Length, (byte)0);
 			for (num = 0; rgPngData[num] != 0; num++)
 			{
 				if (num < 79)
@@ -1172,11 +1172,11 @@ namespace App.Core
 			}
 			if (png.bReadMetaData)
 			{
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789702, PsdStringCodec.a(dwDataLen2, array, 0), ImageGear.Formats.ImGearNativeDataTypes.CHARARRAY, groupID: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789702, TextCodec.GetDefaultString(dwDataLen2, array, 0), ImageGear.Formats.ImGearNativeDataTypes.STRING, ignoredOnSave: false));
 			}
 			if (png.bReadMetaData)
 			{
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789703, PsdStringCodec.a(Math.Max(dwDataLen - dwDataLen2 - 1, 0), rgPngData, dwDataLen2 + 1), ImageGear.Formats.ImGearNativeDataTypes.CHARARRAY, groupID: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789703, TextCodec.GetDefaultString(Math.Max(dwDataLen - dwDataLen2 - 1, 0), rgPngData, dwDataLen2 + 1), ImageGear.Formats.ImGearNativeDataTypes.STRING, ignoredOnSave: false));
 			}
 		}
 
@@ -1191,17 +1191,17 @@ namespace App.Core
 			for (num = 1; num < dwDataLen - 1 && rgPngData[num] != 0; num++)
 			{
 			}
-			string text = PsdStringCodec.a(num, rgPngData, 1);
+			string text = TextCodec.GetDefaultString(num, rgPngData, 1);
 			if (text.Length > 0)
 			{
 				imGearMetadataTree = new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 1933787468);
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789693, rgPngData[0], ImageGear.Formats.ImGearNativeDataTypes.BYTE, groupID: false));
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789691, text, ImageGear.Formats.ImGearNativeDataTypes.CHARARRAY, groupID: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789693, rgPngData[0], ImageGear.Formats.ImGearNativeDataTypes.UINT8, ignoredOnSave: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789691, text, ImageGear.Formats.ImGearNativeDataTypes.STRING, ignoredOnSave: false));
 				for (; num < dwDataLen && rgPngData[num] != 0; num++)
 				{
 				}
-				text = PsdStringCodec.a(Math.Max(rgPngData.Length - 2 - num, 0), rgPngData, num);
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789692, text, ImageGear.Formats.ImGearNativeDataTypes.CHARARRAY, groupID: false));
+				text = TextCodec.GetDefaultString(Math.Max(rgPngData.Length - 2 - num, 0), rgPngData, num);
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789692, text, ImageGear.Formats.ImGearNativeDataTypes.STRING, ignoredOnSave: false));
 				if (png.bReadMetaData)
 				{
 					png.Metadata.Children.Add(imGearMetadataTree);
@@ -1230,19 +1230,19 @@ namespace App.Core
 				imGearMetadataTree = new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.PNG, 1866876531);
 				png.Metadata.Children.Add(imGearMetadataTree);
 			}
-			num = BinaryValueHelper.a(rgPngData, 0, ImageGear.Core.IGByteOrder.MSB);
+			num = ByteConverter.ReadInt32(rgPngData, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 			if (png.bReadMetaData)
 			{
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789728, num, ImageGear.Formats.ImGearNativeDataTypes.SHORT, groupID: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789728, num, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 			}
-			num = BinaryValueHelper.a(rgPngData, 4, ImageGear.Core.IGByteOrder.MSB);
+			num = ByteConverter.ReadInt32(rgPngData, 4, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 			if (png.bReadMetaData)
 			{
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789729, num, ImageGear.Formats.ImGearNativeDataTypes.SHORT, groupID: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789729, num, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 			}
 			if (png.bReadMetaData)
 			{
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789730, rgPngData[8], ImageGear.Formats.ImGearNativeDataTypes.BYTE, groupID: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789730, rgPngData[8], ImageGear.Formats.ImGearNativeDataTypes.UINT8, ignoredOnSave: false));
 			}
 		}
 
@@ -1260,7 +1260,7 @@ namespace App.Core
 			num = (((int)rgPngChunkHdr[0] << 24) | ((int)rgPngChunkHdr[1] << 16) | ((int)rgPngChunkHdr[2] << 8) | rgPngChunkHdr[3]);
 			if (png.bReadMetaData)
 			{
-				png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, num, rgPngData, ImageGear.Formats.ImGearNativeDataTypes.WORDARRAY, groupID: false));
+				png.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, num, rgPngData, ImageGear.Formats.ImGearNativeDataTypes.UINT16, ignoredOnSave: false));
 			}
 		}
 
@@ -1273,7 +1273,7 @@ namespace App.Core
 			byte[] outbuf = null;
 			int outnbytes = 0;
 			int num3 = 0;
-			ArrayHelper.a(array, (byte)0);
+			ArrayResizer.a(array, 0, array.Length, (byte)0);
 			num2 = 0;
 			for (; rgPngData[num3] != 0 && num2 < 79; num2++, num3++)
 			{
@@ -1289,20 +1289,20 @@ namespace App.Core
 			}
 			if (png.bReadMetaData)
 			{
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789704, PsdStringCodec.a(dwDataLen2, array, 0), ImageGear.Formats.ImGearNativeDataTypes.CHARARRAY, groupID: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789704, TextCodec.GetDefaultString(dwDataLen2, array, 0), ImageGear.Formats.ImGearNativeDataTypes.STRING, ignoredOnSave: false));
 			}
 			one_bit_data = rgPngData[num3++];
 			if (png.bReadMetaData)
 			{
-				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789705, one_bit_data, ImageGear.Formats.ImGearNativeDataTypes.CHAR, groupID: false));
+				imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789705, one_bit_data, ImageGear.Formats.ImGearNativeDataTypes.INT8, ignoredOnSave: false));
 			}
 			num = Inflate(stream, stream_offset + dwDataLen2 + 2, dwDataLen - dwDataLen2 - 2, ref outbuf, ref outnbytes);
 			if (num == 0 && outbuf != null && outbuf.GetLength(0) != 0)
 			{
-				string value = PsdStringCodec.a(outnbytes, outbuf, 0);
+				string value = TextCodec.GetDefaultString(outnbytes, outbuf, 0);
 				if (png.bReadMetaData)
 				{
-					imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789706, value, ImageGear.Formats.ImGearNativeDataTypes.CHARARRAY, groupID: false));
+					imGearMetadataTree.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.PNG, 1883789706, value, ImageGear.Formats.ImGearNativeDataTypes.STRING, ignoredOnSave: false));
 				}
 			}
 		}
@@ -1318,7 +1318,7 @@ namespace App.Core
 			byte[] outbuf = null;
 			int outnbytes = 0;
 			int num4 = 0;
-			ArrayHelper.a(array, (byte)0);
+			ArrayResizer.a(array, 0, array.Length, (byte)0);
 			num = 0;
 			while (rgPngData[num4] != 0 && num < 79)
 			{
@@ -1342,7 +1342,7 @@ namespace App.Core
 				num2++;
 			}
 			array2 = new byte[num2 + 1];
-			ArrayHelper.a(array2, (byte)0);
+			ArrayResizer.a(array2, 0, array2.Length, (byte)0);
 			for (int i = 0; i < num2; i++)
 			{
 				array2[i] = rgPngData[i + num4];
@@ -1355,7 +1355,7 @@ namespace App.Core
 				num2++;
 			}
 			array2 = new byte[num2 + 1];
-			ArrayHelper.a(array2, (byte)0);
+			ArrayResizer.a(array2, 0, array2.Length, (byte)0);
 			for (int j = 0; j < num2; j++)
 			{
 				array2[j] = rgPngData[j + num4];
@@ -1379,7 +1379,7 @@ namespace App.Core
 			byte b2 = 0;
 			int num4 = 0;
 			DeflateCodec.DFL_WND_SIZE wnd_size = DeflateCodec.DFL_WND_SIZE.DFL_WND_0K;
-			ImageGear.Core.IGByteOrder iGByteOrder = ImageGear.Core.IGByteOrder.MSB;
+			ImageGear.Core.IGByteOrder iGByteOrder = ImageGear.Core.IGByteOrder.BIG_ENDIAN;
 			DeflateCodec.DeflateState pInfo = new DeflateCodec.DeflateState();
 			pInfo.Empty();
 			long nValue = 0L;
@@ -1388,8 +1388,8 @@ namespace App.Core
 			byte[] array = null;
 			outbuf = null;
 			outnbytes = 0;
-			stream.Seek((long)stream_offset, ImageGear.Core.IGSeekOrigin.Begin);
-			iGByteOrder = stream.a();
+			stream.Seek((long)stream_offset, ImageGear.Core.IGSeekOrigin.BEGIN);
+			iGByteOrder = stream.ByteOrder;
 			b = (byte)stream.ReadByte();
 			b2 = (byte)stream.ReadByte();
 			num4 += 2;
@@ -1423,7 +1423,7 @@ namespace App.Core
 					}
 					else
 					{
-						array = (byte[])ArrayHelper.a(array, (int)((long)num3 + nValue + 2));
+						array = (byte[])ArrayResizer.Resize(array, (int)((long)num3 + nValue + 2));
 					}
 					if (array == null)
 					{
@@ -1431,7 +1431,7 @@ namespace App.Core
 					}
 					else
 					{
-						ArrayHelper.a(array, num3, (int)nValue + 2, (byte)0);
+						ArrayResizer.a(array, num3, (int)nValue + 2, (byte)0);
 						num += DeflateCodec.a(ref pInfo, array, (long)num3, nValue);
 						num3 += (int)nValue;
 					}
@@ -1444,8 +1444,8 @@ namespace App.Core
 				outnbytes = num3;
 			}
 			DeflateCodec.a(ref pInfo);
-			stream.Seek((long)num2, ImageGear.Core.IGSeekOrigin.Begin);
-			stream.a(iGByteOrder);
+			stream.Seek((long)num2, ImageGear.Core.IGSeekOrigin.BEGIN);
+			stream.ByteOrder = iGByteOrder;
 			return num;
 		}
 
@@ -1455,7 +1455,7 @@ namespace App.Core
 			ImageGear.Core.ImGearDIB dib = inPage.DIB;
 			if (container.a.PNG_Img_Offset != 0)
 			{
-				stream.Seek(container.a.PNG_Img_Offset, ImageGear.Core.IGSeekOrigin.Begin);
+				stream.Seek(container.a.PNG_Img_Offset, ImageGear.Core.IGSeekOrigin.BEGIN);
 				DecodeImage(stream, ref container.a.PNG_hdr, ref container.a, ref dib);
 			}
 		}
@@ -1534,9 +1534,9 @@ namespace App.Core
 			maxRowBytes = rowBytes;
 			rawRow = new byte[rowBytes];
 			prevRow = new byte[rowBytes];
-			ArrayHelper.a(prevRow, 0, rowBytes, (byte)0);
+			ArrayResizer.a(prevRow, 0, rowBytes, (byte)0);
 			ImageGear.Core.ImGearColorSpace colorSpace = lpDIB_Img.ColorSpace;
-			if ((colorSpace.Value == ImageGear.Core.ImGearColorSpaceIDs.BlackIsZeroWithAlpha || lpDIB_Img.ColorSpace.Value == ImageGear.Core.ImGearColorSpaceIDs.RGBwithAlpha) && keepAlpha)
+			if ((colorSpace.Value == ImageGear.Core.ImGearColorSpaceIDs.GyA || lpDIB_Img.ColorSpace.Value == ImageGear.Core.ImGearColorSpaceIDs.RGBA) && keepAlpha)
 			{
 				alphaRowSize = RowSize(lpDIB_Img.Width, lpDIB_Img.ChannelDepths[lpDIB_Img.ChannelCount - 1]);
 				alphaRow = new byte[alphaRowSize];
@@ -1563,7 +1563,7 @@ namespace App.Core
 				for (index = 0; index < bufferCount; index++)
 				{
 					evenRows[index] = new byte[pixelRowSize];
-					ArrayHelper.a((byte[])evenRows[index], (byte)255);
+					ArrayResizer.a((byte[])evenRows[index], 0, ((byte[])evenRows[index]).Length, (byte)255);
 				}
 				evenAlphaRows = new System.Array[bufferCount];
 				for (index = 0; index < bufferCount; index++)
@@ -1571,7 +1571,7 @@ namespace App.Core
 					if (keepAlpha)
 					{
 						evenAlphaRows[index] = new byte[alphaRowSize];
-						ArrayHelper.a((byte[])evenAlphaRows[index], (byte)255);
+						ArrayResizer.a((byte[])evenAlphaRows[index], 0, ((byte[])evenAlphaRows[index]).Length, (byte)255);
 					}
 					else
 					{
@@ -1690,7 +1690,7 @@ namespace App.Core
 				ReleaseReader(pInfo.lpCBreadData);
 			}
 			DeflateCodec.a(ref pInfo);
-			ios_Img.a(ImageGear.Core.IGByteOrder.MSB);
+			ios_Img.ByteOrder = ImageGear.Core.IGByteOrder.BIG_ENDIAN;
 			return 0;
 		}
 
@@ -1703,15 +1703,15 @@ namespace App.Core
 			{
 			case 1:
 			{
-				DibRowWriter rowWriter = (DibRowWriter)lpDIB_Img;
-				int[] array = PixelConverter.b(rowWriter.Width);
-				PixelConverter.a(lpPixelRow, 0, array, rowWriter.Width);
-				rowWriter.a[dwPixelPos] = PixelConverter.b(array);
+				RunLengthDib rowWriter = (RunLengthDib)lpDIB_Img;
+				int[] array = PixelStorage.b(rowWriter.Width);
+				PixelStorage.a(lpPixelRow, 0, array, rowWriter.Width);
+				rowWriter.RowRuns[dwPixelPos] = PixelStorage.PackRow(array);
 				break;
 			}
 			case 4:
 			{
-				DibBuffer dibBuffer = (DibBuffer)lpDIB_Img;
+				ArrayDIB dibBuffer = (ArrayDIB)lpDIB_Img;
 				if (!flag)
 				{
 					PixelConverter.g(lpPixelRow, 0, (byte[])raster.Content, raster.Offset, dibBuffer.Width);
@@ -1729,7 +1729,7 @@ namespace App.Core
 			case 8:
 				if (lpDIB_Img.ChannelCount > 2)
 				{
-					DibBuffer dibBuffer = (DibBuffer)lpDIB_Img;
+					ArrayDIB dibBuffer = (ArrayDIB)lpDIB_Img;
 					if (!flag)
 					{
 						for (int i = 0; i < num; i++)
@@ -1767,17 +1767,17 @@ namespace App.Core
 				break;
 			case 16:
 			{
-				ImageGear.Core.IGByteOrder order = ImageGear.Core.IGByteOrder.MSB;
+				ImageGear.Core.IGByteOrder order = ImageGear.Core.IGByteOrder.BIG_ENDIAN;
 				if (lpDIB_Img.ChannelCount > 2)
 				{
-					DibBuffer dibBuffer = (DibBuffer)lpDIB_Img;
+					ArrayDIB dibBuffer = (ArrayDIB)lpDIB_Img;
 					int num2;
 					if (!flag)
 					{
 						num2 = 0;
 						for (int i = 0; i < num; i += 2)
 						{
-							((short[])raster.Content)[raster.Offset + num2] = BinaryValueHelper.a(lpPixelRow, i, order);
+							((short[])raster.Content)[raster.Offset + num2] = ByteConverter.ReadInt16(lpPixelRow, i, order);
 							num2++;
 						}
 						return;
@@ -1786,13 +1786,13 @@ namespace App.Core
 					int alphaPos = 0;
 					for (int n = 0; n < dibBuffer.Width; n++)
 					{
-						((short[])raster.Content)[raster.Offset + n * 4] = BinaryValueHelper.a(lpPixelRow, pixelPos, order);
+						((short[])raster.Content)[raster.Offset + n * 4] = ByteConverter.ReadInt16(lpPixelRow, pixelPos, order);
 						pixelPos += 2;
-						((short[])raster.Content)[raster.Offset + n * 4 + 1] = BinaryValueHelper.a(lpPixelRow, pixelPos, order);
+						((short[])raster.Content)[raster.Offset + n * 4 + 1] = ByteConverter.ReadInt16(lpPixelRow, pixelPos, order);
 						pixelPos += 2;
-						((short[])raster.Content)[raster.Offset + n * 4 + 2] = BinaryValueHelper.a(lpPixelRow, pixelPos, order);
+						((short[])raster.Content)[raster.Offset + n * 4 + 2] = ByteConverter.ReadInt16(lpPixelRow, pixelPos, order);
 						pixelPos += 2;
-						((short[])raster.Content)[raster.Offset + n * 4 + 3] = BinaryValueHelper.a(lpPixelRow_alpha, alphaPos, order);
+						((short[])raster.Content)[raster.Offset + n * 4 + 3] = ByteConverter.ReadInt16(lpPixelRow_alpha, alphaPos, order);
 						alphaPos += 2;
 					}
 				}
@@ -1800,15 +1800,15 @@ namespace App.Core
 				{
 					for (int num6 = 0; num6 < lpDIB_Img.Width; num6++)
 					{
-						((short[])raster.Content)[raster.Offset + num6] = BinaryValueHelper.a(lpPixelRow, num6 * 2, order);
+						((short[])raster.Content)[raster.Offset + num6] = ByteConverter.ReadInt16(lpPixelRow, num6 * 2, order);
 					}
 				}
 				else
 				{
 					for (int num7 = 0; num7 < lpDIB_Img.Width; num7++)
 					{
-						((short[])raster.Content)[raster.Offset + num7 * 2] = BinaryValueHelper.a(lpPixelRow, num7 * 2, order);
-						((short[])raster.Content)[raster.Offset + num7 * 2 + 1] = BinaryValueHelper.a(lpPixelRow_alpha, num7 * 2, order);
+						((short[])raster.Content)[raster.Offset + num7 * 2] = ByteConverter.ReadInt16(lpPixelRow, num7 * 2, order);
+						((short[])raster.Content)[raster.Offset + num7 * 2 + 1] = ByteConverter.ReadInt16(lpPixelRow_alpha, num7 * 2, order);
 					}
 				}
 				break;
@@ -2372,7 +2372,7 @@ namespace App.Core
 				return b;
 			}
 			int num3 = index * bit_depth / 8;
-			short result = BinaryValueHelper.a(io_buffer, num3, ImageGear.Core.IGByteOrder.MSB);
+			short result = ByteConverter.ReadInt16(io_buffer, num3, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 			return result;
 		}
 
@@ -2485,11 +2485,11 @@ namespace App.Core
 				{
 					int[] array = (int[])inData.Content;
 					int num2 = (header.width + 7) / 8;
-					PixelConverter.a(array, out_buff, out_offset, num2);
+					PixelStorage.a(array, out_buff, out_offset, num2);
 					break;
 				}
 				case 4:
-					PixelConverter.a((byte[])inData.Content, inData.Offset, out_buff, out_offset, PixValCount, header.width, packedIn0: false);
+					PixelStorage.a((byte[])inData.Content, inData.Offset, out_buff, out_offset, PixValCount, header.width, allocatePixels: false);
 					break;
 				case 8:
 					System.Array.Copy((byte[])inData.Content, inData.Offset + num, out_buff, out_offset, header.width);
@@ -2517,11 +2517,11 @@ namespace App.Core
 				{
 					int[] array2 = (int[])inData.Content;
 					int num2 = (header.width + 7) / 8;
-					PixelConverter.a(array2, out_buff, out_offset, num2);
+					PixelStorage.a(array2, out_buff, out_offset, num2);
 					break;
 				}
 				case 4:
-					PixelConverter.a((byte[])inData.Content, inData.Offset, out_buff, out_offset, PixValCount, header.width, packedIn0: false);
+					PixelStorage.a((byte[])inData.Content, inData.Offset, out_buff, out_offset, PixValCount, header.width, allocatePixels: false);
 					break;
 				case 8:
 					System.Array.Copy((byte[])inData.Content, inData.Offset + num, out_buff, out_offset, header.width);
@@ -2616,7 +2616,7 @@ namespace App.Core
 				pInfo.pIntPngMemBuf = null;
 			}
 			AT_PNGCHUNK aT_PNGCHUNK = default(AT_PNGCHUNK);
-			aT_PNGCHUNK.Initialize(PsdStringCodec.c("IEND"), null, 0);
+			aT_PNGCHUNK.Initialize(TextCodec.GetDefaultBytes("IEND"), null, 0);
 			aT_PNGCHUNK.WriteTo(ios_Img);
 			return result;
 		}
@@ -2627,7 +2627,7 @@ namespace App.Core
 			if (lpCBwrittenData != null)
 			{
 				AT_PNG_WRITE_TRANSFER_DATA lpImgData = (AT_PNG_WRITE_TRANSFER_DATA)lpCBwrittenData.lpImgData;
-				ImageGear.Core.ImGearArrayRef pntData = lpImgData.convInfo.a(lpImgData.lpDIB_Img, dwRowIdx, lpImgData.convInfo);
+				ImageGear.Core.ImGearArrayRef pntData = lpImgData.convInfo.RowFetcher(lpImgData.lpDIB_Img, dwRowIdx, lpImgData.convInfo);
 				num += PackRow(lpImgData.lpHdr_Img, lpSrcBuff, buffPosInRow, dwByteCnt, pntData);
 			}
 			return num;
@@ -2643,7 +2643,7 @@ namespace App.Core
 			int num4 = transferData.dwChunkSize;
 			int nSizeRead = 0;
 			int num5 = 0;
-			byte[] data = PsdStringCodec.c("IDAT");
+			byte[] data = TextCodec.GetDefaultBytes("IDAT");
 			while (num2 > 0)
 			{
 				nSizeRead = Math.Min(num4, num2);
@@ -2663,12 +2663,12 @@ namespace App.Core
 		{
 			int num = Math.Max(lpSourceBuff.Length, 8192);
 			byte[] array = new byte[num];
-			ArrayHelper.a(array, (byte)0);
+			ArrayResizer.a(array, 0, array.Length, (byte)0);
 			int nBytesOut = 0;
 			short num2 = 0;
 			byte[] array2 = new byte[4];
-			EndianStream stream = EndianStream.a(array, 0, array.Length, ImageGear.Core.IGStreamAccess.Write);
-			stream.a(ImageGear.Core.IGByteOrder.MSB);
+			EndianStream stream = EndianStream.OpenBuffer(array, 0, array.Length, ImageGear.Core.IGStreamAccess.WRITE);
+			stream.ByteOrder = ImageGear.Core.IGByteOrder.BIG_ENDIAN;
 			DeflateCodec.DeflateState pInfo = new DeflateCodec.DeflateState();
 			pInfo.Empty();
 			int num3 = DeflateCodec.a(ref pInfo, stream, DeflateCodec.DFL_MODE_COMPR.DFL_MODE_COMPRESS, pngEncodeInfo.a.comp_level, DeflateCodec.DFL_WND_SIZE.DFL_WND_32K, 16384, 5);
@@ -2687,7 +2687,7 @@ namespace App.Core
 			pInfo.IOb_write_Custom_set(null, null);
 			pInfo.pIntPngMemBuf = null;
 			int num5 = (int)stream.Position;
-			array = (byte[])ArrayHelper.a(array, num5);
+			array = (byte[])ArrayResizer.Resize(array, num5);
 			return array;
 		}
 
@@ -2700,7 +2700,7 @@ namespace App.Core
 				imGearMetadataLeaf = (ImageGear.Core.ImGearMetadataLeaf)imGearMetadataNode;
 				if (imGearMetadataLeaf != null && !(imGearMetadataLeaf.Data is System.Array))
 				{
-					BinaryValueHelper.a(ToInt(imGearMetadataLeaf.Data), data, offset_from, ImageGear.Core.IGByteOrder.MSB);
+					ByteConverter.WriteInt32(ToInt(imGearMetadataLeaf.Data), data, offset_from, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 				}
 			}
 			imGearMetadataNode = metadata.Children.LookUp(1883789701);
@@ -2709,7 +2709,7 @@ namespace App.Core
 				imGearMetadataLeaf = (ImageGear.Core.ImGearMetadataLeaf)imGearMetadataNode;
 				if (imGearMetadataLeaf != null && !(imGearMetadataLeaf.Data is System.Array))
 				{
-					BinaryValueHelper.a(ToInt(imGearMetadataLeaf.Data), data, offset_from + 4, ImageGear.Core.IGByteOrder.MSB);
+					ByteConverter.WriteInt32(ToInt(imGearMetadataLeaf.Data), data, offset_from + 4, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
 				}
 			}
 		}
@@ -2725,7 +2725,7 @@ namespace App.Core
 			if (imGearMetadataNode != null && imGearMetadataNode is ImageGear.Core.ImGearMetadataTree && imGearMetadataNode.Format == ImageGear.Formats.ImGearMetadataFormats.PNG)
 			{
 				byte[] array = new byte[32];
-				ArrayHelper.a(array, (byte)0);
+				ArrayResizer.a(array, 0, array.Length, (byte)0);
 				ImageGear.Core.ImGearMetadataTree tree = (ImageGear.Core.ImGearMetadataTree)imGearMetadataNode;
 				imGearMetadataNode = tree.Children.LookUp(1883789696);
 				if (imGearMetadataNode != null && imGearMetadataNode is ImageGear.Core.ImGearMetadataTree)
@@ -2747,7 +2747,7 @@ namespace App.Core
 				{
 					WriteChromaticityPair((ImageGear.Core.ImGearMetadataTree)imGearMetadataNode, ref array, 24);
 				}
-				byte[] data = PsdStringCodec.c("cHRM");
+				byte[] data = TextCodec.GetDefaultBytes("cHRM");
 				AddChunk(chunk, data, array, array.Length);
 			}
 		}
@@ -2767,8 +2767,8 @@ namespace App.Core
 				ImageGear.Core.ImGearMetadataLeaf imGearMetadataLeaf = (ImageGear.Core.ImGearMetadataLeaf)imGearMetadataNode;
 				if (!(imGearMetadataLeaf.Data is System.Array))
 				{
-					BinaryValueHelper.a(ToInt(imGearMetadataLeaf.Data), data, 0, ImageGear.Core.IGByteOrder.MSB);
-					data = PsdStringCodec.c("gAMA");
+					ByteConverter.WriteInt32(ToInt(imGearMetadataLeaf.Data), data, 0, ImageGear.Core.IGByteOrder.BIG_ENDIAN);
+					data = TextCodec.GetDefaultBytes("gAMA");
 					AddChunk(chunk, data, array, array.Length);
 				}
 			}

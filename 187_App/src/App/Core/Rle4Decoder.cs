@@ -28,7 +28,7 @@ namespace App.Core
 						decoded = state.Record[0];
 						if (decoded <= uncompressedLength)
 						{
-							ArrayHelper.Fill(buffer, position, (decoded + 1) / 2, (byte)0);
+							ArrayResizer.a(buffer, position, (decoded + 1) / 2, (byte)0);
 							position += decoded / 2;
 							state.State = AbsoluteCode;
 						}
@@ -40,12 +40,12 @@ namespace App.Core
 					else
 					{
 						decoded = uncompressedLength;
-						ArrayHelper.Fill(buffer, position, (decoded + 1) / 2, (byte)0);
+						ArrayResizer.a(buffer, position, (decoded + 1) / 2, (byte)0);
 					}
 					break;
 				case EndOfBitmapCode:
 					decoded = uncompressedLength;
-					ArrayHelper.Fill(buffer, position, (decoded + 1) / 2, (byte)0);
+					ArrayResizer.a(buffer, position, (decoded + 1) / 2, (byte)0);
 					break;
 				default:
 					state.State = AbsoluteCode;
@@ -70,7 +70,7 @@ namespace App.Core
 						state.Record[0]--;
 						decoded++;
 					}
-					ArrayHelper.Fill(buffer, position, (state.Record[0] + 1) / 2, state.Record[1]);
+					ArrayResizer.a(buffer, position, (state.Record[0] + 1) / 2, state.Record[1]);
 					position += state.Record[0] / 2;
 					decoded += state.Record[0];
 					continue;
@@ -84,7 +84,7 @@ namespace App.Core
 							buffer[position++] &= 0xF0;
 							decoded++;
 						}
-						ArrayHelper.Fill(buffer, position, (uncompressedLength - decoded + 1) / 2, (byte)0);
+						ArrayResizer.a(buffer, position, (uncompressedLength - decoded + 1) / 2, (byte)0);
 						state.State = EndOfLineCode;
 						break;
 					case EndOfBitmapCode:
@@ -93,7 +93,7 @@ namespace App.Core
 							buffer[position++] &= 0xF0;
 							decoded++;
 						}
-						ArrayHelper.Fill(buffer, position, (uncompressedLength - decoded + 1) / 2, (byte)0);
+						ArrayResizer.a(buffer, position, (uncompressedLength - decoded + 1) / 2, (byte)0);
 						state.State = EndOfBitmapCode;
 						break;
 					case DeltaCode:
@@ -102,7 +102,7 @@ namespace App.Core
 						{
 							if (decoded + state.Record[0] <= uncompressedLength)
 							{
-								ArrayHelper.Fill(buffer, position, state.Record[0] / 2, (byte)0);
+								ArrayResizer.a(buffer, position, state.Record[0] / 2, (byte)0);
 								decoded += state.Record[0];
 								position += state.Record[0] / 2;
 							}
@@ -119,7 +119,7 @@ namespace App.Core
 								buffer[position++] &= 0xF0;
 								decoded++;
 							}
-							ArrayHelper.Fill(buffer, position, (uncompressedLength - decoded + 1) / 2, (byte)0);
+							ArrayResizer.a(buffer, position, (uncompressedLength - decoded + 1) / 2, (byte)0);
 							state.State = DeltaCode;
 						}
 						break;

@@ -130,7 +130,7 @@ namespace App.Core
 						int packedCount = (end - start + 1) / 2;
 						for (index = 0; index < packedCount + packedCount % 2; index++)
 						{
-							stream.WriteByte(pixels[start + index]);
+							stream.WriteByteValue(pixels[start + index]);
 						}
 						mode = EncodeNone;
 						break;

@@ -105,11 +105,11 @@ namespace App.Core
 						{
 							if (start + index < length)
 							{
-								stream.WriteByte(pixels[start + index]);
+								stream.WriteByteValue(pixels[start + index]);
 							}
 							else
 							{
-								stream.WriteByte((byte)0);
+								stream.WriteByteValue((byte)0);
 							}
 						}
 						mode = EncodeNone;

@@ -15,7 +15,7 @@ namespace App.Core
 	{
 		static ImGearNativeDataTypes ChangeDataType(TiffDataTypes type)
 		{
-			ImGearNativeDataTypes n = ImGearNativeDataTypes.NONE;
+			ImGearNativeDataTypes n = ImGearNativeDataTypes.UNKNOWN;
 			foreach (TypeMapping mapping in id)
 			{
 				if (mapping.a == type)
@@ -88,7 +88,7 @@ namespace App.Core
 			object n = null;
 			if (count > 1)
 			{
-				byte[] bytes = BinaryValueHelper.a(value, byteOrder);
+				byte[] bytes = ByteConverter.GetBytesInt32(value, byteOrder);
 				n = DecodeValueBytes(type, count, byteOrder, bytes);
 			}
 			else
@@ -100,7 +100,7 @@ namespace App.Core
 					case TiffDataTypes.DOUBLE:
 						break;
 					case TiffDataTypes.ASCII:
-						if (byteOrder == IGByteOrder.INTEL)
+						if (byteOrder == IGByteOrder.LITTLE_ENDIAN)
 						{
 							n = Convert.ToString((byte)value);
 						}
@@ -111,7 +111,7 @@ namespace App.Core
 						break;
 					case TiffDataTypes.SHORT:
 					case TiffDataTypes.SSHORT:
-						if (byteOrder == IGByteOrder.INTEL)
+						if (byteOrder == IGByteOrder.LITTLE_ENDIAN)
 						{
 							n = (short)value;
 						}
@@ -129,7 +129,7 @@ namespace App.Core
 						break;
 					case TiffDataTypes.BYTE:
 					default:
-						if (byteOrder == IGByteOrder.INTEL)
+						if (byteOrder == IGByteOrder.LITTLE_ENDIAN)
 						{
 							n = (byte)value;
 						}
@@ -142,7 +142,7 @@ namespace App.Core
 			}
 			if (n == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL);
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE);
 			}
 			return n;
 		}
@@ -154,22 +154,22 @@ namespace App.Core
 			switch (type)
 			{
 				case TiffDataTypes.ASCII:
-					n = PsdStringCodec.b(count, data, 0);
+					n = TextCodec.GetTrimmedString(count, data, 0);
 					break;
 				case TiffDataTypes.SHORT:
 				case TiffDataTypes.SSHORT:
 					count = Math.Min(count, data.Length / 2);
-					n = ArrayHelper.a(count, data, 0, byteOrder);
+					n = ArrayResizer.a(count, data, 0, byteOrder);
 					break;
 				case TiffDataTypes.LONG:
 				case TiffDataTypes.SLONG:
 					count = Math.Min(count, data.Length / 4);
-					n = ArrayHelper.a(count, data, 0, byteOrder);
+					n = ArrayResizer.a(count, data, 0, byteOrder);
 					break;
 				case TiffDataTypes.RATIONAL:
 				case TiffDataTypes.SRATIONAL:
 					count = Math.Min(count, data.Length / 8);
-					ImGearRationalInt[] rationals = ArrayHelper.a(count, data, 0, byteOrder);
+					ImGearRationalInt[] rationals = ArrayResizer.a(count, data, 0, byteOrder);
 					if (count == 1)
 					{
 						n = rationals[0];
@@ -181,7 +181,7 @@ namespace App.Core
 					break;
 				case TiffDataTypes.FLOAT:
 					count = Math.Min(count, data.Length / 4);
-					float[] floats = ArrayHelper.a(count, data, 0);
+					float[] floats = ArrayResizer.a(count, data, 0);
 					if (count == 1)
 					{
 						n = floats[0];
@@ -193,7 +193,7 @@ namespace App.Core
 					break;
 				case TiffDataTypes.DOUBLE:
 					count = Math.Min(count, data.Length / 8);
-					double[] doubles = ArrayHelper.a(count, data, 0);
+					double[] doubles = ArrayResizer.a(count, data, 0);
 					if (count == 1)
 					{
 						n = doubles[0];
@@ -207,14 +207,14 @@ namespace App.Core
 				default:
 					if (count != data.Length)
 					{
-						data = (byte[])ArrayHelper.a((Array)data, count);
+						data = (byte[])ArrayResizer.Resize((Array)data, count);
 					}
 					n = data;
 					break;
 			}
 			if (n == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL);
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE);
 			}
 			return n;
 		}
@@ -228,11 +228,11 @@ namespace App.Core
 				byte[] bytes = EncodeValueBytes(type, count, byteOrder, value);
 				byte[] buffer = new byte[4];
 				bytes.CopyTo(buffer, 0);
-				n = BinaryValueHelper.a(buffer, 0, byteOrder);
+				n = ByteConverter.ReadInt32(buffer, 0, byteOrder);
 			}
 			else if (value is byte)
 			{
-				if (byteOrder == IGByteOrder.INTEL)
+				if (byteOrder == IGByteOrder.LITTLE_ENDIAN)
 				{
 					n = (byte)value;
 				}
@@ -243,7 +243,7 @@ namespace App.Core
 			}
 			else if (value is sbyte)
 			{
-				if (byteOrder == IGByteOrder.INTEL)
+				if (byteOrder == IGByteOrder.LITTLE_ENDIAN)
 				{
 					n = (sbyte)value;
 				}
@@ -254,7 +254,7 @@ namespace App.Core
 			}
 			else if (value is string)
 			{
-				if (byteOrder == IGByteOrder.INTEL)
+				if (byteOrder == IGByteOrder.LITTLE_ENDIAN)
 				{
 					n = Convert.ToByte((string)value);
 				}
@@ -265,7 +265,7 @@ namespace App.Core
 			}
 			else if (value is ushort)
 			{
-				if (byteOrder == IGByteOrder.INTEL)
+				if (byteOrder == IGByteOrder.LITTLE_ENDIAN)
 				{
 					n = (ushort)value;
 				}
@@ -276,7 +276,7 @@ namespace App.Core
 			}
 			else if (value is short)
 			{
-				if (byteOrder == IGByteOrder.INTEL)
+				if (byteOrder == IGByteOrder.LITTLE_ENDIAN)
 				{
 					n = (short)value;
 				}
@@ -295,7 +295,7 @@ namespace App.Core
 			}
 			else if (value is ImGearRationalInt)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL);
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE);
 			}
 			else if (value is float)
 			{
@@ -303,11 +303,11 @@ namespace App.Core
 			}
 			else if (value is double)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL);
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE);
 			}
 			else
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL, "Unknown type for TIFF: " + value.GetType().ToString() + ".");
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Unknown type for TIFF: " + value.GetType().ToString() + ".");
 			}
 			return n;
 		}
@@ -319,12 +319,12 @@ namespace App.Core
 			if (value is ImGearRationalInt)
 			{
 				n = new byte[8];
-				BinaryValueHelper.a((ImGearRationalInt)value, n, 0, byteOrder);
+				ByteConverter.WriteRational((ImGearRationalInt)value, n, 0, byteOrder);
 			}
 			else if (value is double)
 			{
 				n = new byte[8];
-				BinaryValueHelper.a((double)value, n, 0);
+				ByteConverter.WriteDouble((double)value, n, 0);
 			}
 			else if (value is byte[])
 			{
@@ -342,39 +342,39 @@ namespace App.Core
 				{
 					text = text + '\0';
 				}
-				n = PsdStringCodec.c(text);
+				n = TextCodec.GetDefaultBytes(text);
 			}
 			else if (value is ushort[])
 			{
-				n = ArrayHelper.a(count * 2, (ushort[])value, 0, byteOrder);
+				n = ArrayResizer.a(count * 2, (ushort[])value, 0, byteOrder);
 			}
 			else if (value is short[])
 			{
-				n = ArrayHelper.a(count * 2, (short[])value, 0, byteOrder);
+				n = ArrayResizer.a(count * 2, (short[])value, 0, byteOrder);
 			}
 			else if (value is uint[])
 			{
-				n = ArrayHelper.a(count * 4, (uint[])value, 0, byteOrder);
+				n = ArrayResizer.a(count * 4, (uint[])value, 0, byteOrder);
 			}
 			else if (value is int[])
 			{
-				n = ArrayHelper.a(count * 4, (int[])value, 0, byteOrder);
+				n = ArrayResizer.a(count * 4, (int[])value, 0, byteOrder);
 			}
 			else if (value is ImGearRationalInt[])
 			{
-				n = ArrayHelper.a(count * 4 * 2, (ImGearRationalInt[])value, 0, byteOrder);
+				n = ArrayResizer.a(count * 4 * 2, (ImGearRationalInt[])value, 0, byteOrder);
 			}
 			else if (value is float[])
 			{
-				n = ArrayHelper.a(count * 4, (float[])value, 0, byteOrder);
+				n = ArrayResizer.a(count * 4, (float[])value, 0, byteOrder);
 			}
 			else if (value is double[])
 			{
-				n = ArrayHelper.a(count * 8, (double[])value, 0, byteOrder);
+				n = ArrayResizer.a(count * 8, (double[])value, 0, byteOrder);
 			}
 			else
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL, "Unknown type for TIFF: " + value.GetType().ToString() + ".");
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Unknown type for TIFF: " + value.GetType().ToString() + ".");
 			}
 			return n;
 		}
@@ -475,7 +475,7 @@ namespace App.Core
 				}
 			}
 
-			ImGearException.ThrowError(ImGearErrorCodes.ERROR_BADFILEFORMAT, "Can't find TIFF pixel codec: " + type.ToString() + ".");
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Can't find TIFF pixel codec: " + type.ToString() + ".");
 
 			return null;
 		}
@@ -510,7 +510,7 @@ namespace App.Core
 
 		public override bool CanBeDetected(EndianStream stream)
 		{
-			ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL, "Wrong overload has been called. Use overload that has DetectData parameter.");
+			ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Wrong overload has been called. Use overload that has DetectData parameter.");
 			return false;
 		}
 
@@ -528,7 +528,7 @@ namespace App.Core
 				int read = stream.ReadMax(signature, 0, 2);
 				if (read == 2)
 				{
-					short byteOrderMark = BinaryValueHelper.a(signature, 0, IGByteOrder.INTEL);
+					short byteOrderMark = ByteConverter.ReadInt16(signature, 0, IGByteOrder.LITTLE_ENDIAN);
 					if (byteOrderMark == 18761 || byteOrderMark == 19789)
 					{
 						byte excludedMarker = 0xBC;
@@ -549,7 +549,7 @@ namespace App.Core
 			stream.Seek(0, IGSeekOrigin.BEGIN);
 			reader.Read(stream, true);
 			reader.GetMetadata();
-			return reader.cb();
+			return reader.PageCount;
 		}
 
 		public override Codecs.PageCollectionBase DecodeDocumentHeader(EndianStream stream, bool readMetaData, Codecs.FormatOptions frmtOptions)
@@ -565,27 +565,27 @@ namespace App.Core
 		{
 			stream.Seek(offset, IGSeekOrigin.BEGIN);
 
-			short byteOrderMark = stream.a();
+			short byteOrderMark = stream.ReadInt16();
 			if (byteOrderMark == 18761)
 			{
-				stream.a(IGByteOrder.INTEL);
+				stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			}
 			else if (byteOrderMark == 19789)
 			{
-				stream.a(IGByteOrder.MOTOROLA);
+				stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 			}
 			else
 			{
 				return null;
 			}
-			stream.a();
-			long ifdOffset = stream.b9();
+			stream.ReadInt16();
+			long ifdOffset = stream.ReadInt32();
 
 			TiffOptions options = (TiffOptions)GetOptions();
 			TiffHeader header = new TiffHeader();
 			stream.Seek(ifdOffset + offset, IGSeekOrigin.BEGIN);
 			header.ReadMetadata(stream, options, new ImGearLoadOptions(), (int)offset);
-			return (ImGearMetadataTree)((ImGearMetadataNode)header.a()).Clone();
+			return (ImGearMetadataTree)((ImGearMetadataNode)header.Metadata).Clone();
 		}
 
 		void ApplyByteOrder(ImGearMetadataTree metadata, EndianStream stream)
@@ -598,11 +598,11 @@ namespace App.Core
 					short byteOrderMark = (short)ToInt(leaf.Data);
 					if (byteOrderMark == 18761)
 					{
-						stream.a(IGByteOrder.INTEL);
+						stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 					}
 					else if (byteOrderMark == 19789)
 					{
-						stream.a(IGByteOrder.MOTOROLA);
+						stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 					}
 				}
 			}
@@ -610,7 +610,7 @@ namespace App.Core
 
 		public override Codecs.FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
-			ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL, "Wrong overload has been called. Use overload that has DetectData parameter.");
+			ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Wrong overload has been called. Use overload that has DetectData parameter.");
 			return null;
 		}
 
@@ -636,11 +636,11 @@ namespace App.Core
 				TiffFileReader reader = new TiffFileReader();
 				stream.Seek(0, IGSeekOrigin.BEGIN);
 				reader.Read(stream, true, PageNum + 1);
-				if (PageNum >= reader.cb())
+				if (PageNum >= reader.PageCount)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_IMAGE_NOT_LOADED, "Page does not exist.", PageNum, reader.cb());
+					ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS, "Page does not exist.", PageNum, reader.PageCount);
 				}
-				stream.Seek(reader.m(PageNum), IGSeekOrigin.BEGIN);
+				stream.Seek(reader.GetPageOffset(PageNum), IGSeekOrigin.BEGIN);
 				header = ReadPageHeader(stream, (TiffOptions)frmtOptions, loadOptions);
 			}
 
@@ -725,7 +725,7 @@ namespace App.Core
 		public Codecs.FormatInfoBase CreateHeaderFromMetadata(EndianStream stream, Codecs.FormatOptions options, ImGearMetadataTree metadata)
 		{
 			TiffHeader header = new TiffHeader();
-			header.a((ImGearMetadataTree)((ImGearMetadataNode)metadata).Clone());
+			header.Metadata = (ImGearMetadataTree)((ImGearMetadataNode)metadata).Clone();
 			header.InitHeaderFields(stream, (TiffOptions)options);
 			header.options = (TiffOptions)options;
 
@@ -757,7 +757,7 @@ namespace App.Core
 					{
 						reverseBits = true;
 					}
-					codec = CreateStripCodec(StripCodecType.Simple, dib, header, stream, new Codecs.ByteOrderRunLengthDecoder(reverseBits, stream.a()));
+					codec = CreateStripCodec(StripCodecType.Simple, dib, header, stream, new Codecs.ByteOrderRunLengthDecoder(reverseBits, stream.ByteOrder));
 					break;
 				case ImGearTIFFCompression.CCITT_1D:
 				case ImGearTIFFCompression.GROUP_3:
@@ -776,7 +776,7 @@ namespace App.Core
 					codec = CreateStripCodec(StripCodecType.Deflate, dib, header, stream, null);
 					break;
 				default:
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_UNSUPPORTEDTYPE);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE);
 					break;
 			}
 
@@ -808,7 +808,7 @@ namespace App.Core
 
 			stream.Seek(offset, IGSeekOrigin.BEGIN);
 
-			JPEGMarker marker = (JPEGMarker)(ushort)stream.a();
+			JPEGMarker marker = (JPEGMarker)(ushort)stream.ReadInt16();
 			if (marker == JPEGMarker.SOI)
 			{
 				isSoi = true;
@@ -822,9 +822,9 @@ namespace App.Core
 		{
 			if (bitsPerChannel == 12)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_UNSUPPORTEDTYPE, "Saving of 12bpc images to tiled TIFF is not implemented yet.");
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE, "Saving of 12bpc images to tiled TIFF is not implemented yet.");
 			}
-			int bytes = PixelMath.l(width, bitsPerChannel / bitsPerSample);
+			int bytes = MathHelper.CeilDiv(width, bitsPerChannel / bitsPerSample);
 			if (!planar)
 			{
 				bytes *= samplesPerPixel;
@@ -842,7 +842,7 @@ namespace App.Core
 			}
 			else
 			{
-				bytes = PixelMath.l(width, bitsPerChannel / bitsPerSample);
+				bytes = MathHelper.CeilDiv(width, bitsPerChannel / bitsPerSample);
 				if (!planar)
 				{
 					bytes *= samplesPerPixel;
@@ -906,7 +906,7 @@ namespace App.Core
 			byte[] samples = data;
 
 			// invert samples stored with white as zero
-			if (header.PhotoInterp == ImGearPhotoInterpretations.WHITE_IS_ZERO)
+			if (header.PhotoInterp == ImGearPhotoInterpretations.WHITEZERO)
 			{
 				for (int i = 0; i < length; i++)
 				{
@@ -931,7 +931,7 @@ namespace App.Core
 
 			if (header.PhotoInterp == ImGearPhotoInterpretations.CIELAB)
 			{
-				PixelConverter.b(samplesPerPixel, dib.ChannelDepths, header.Width, data, offset);
+				PixelStorage.b(samplesPerPixel, dib.ChannelDepths, header.Width, data, offset);
 			}
 
 			// bits per pixel in DIB and TIFF sample
@@ -949,14 +949,14 @@ namespace App.Core
 			}
 			else if (header.BitsPerSample[0] == 12)
 			{
-				PixelConverter.a(data, offset, (short[])raster.Content, raster.Offset, dib.Width * dib.ChannelCount);
+				PixelStorage.a(data, offset, (short[])raster.Content, raster.Offset, dib.Width * dib.ChannelCount);
 			}
 		}
 
 		internal static void CopyDecodedInts(TiffHeader header, ImGearDIB dib, int[] data, int offset, int length, int row, IGByteOrder byteOrder)
 		{
 			// invert samples stored with white as zero
-			if (header.PhotoInterp == ImGearPhotoInterpretations.WHITE_IS_ZERO)
+			if (header.PhotoInterp == ImGearPhotoInterpretations.WHITEZERO)
 			{
 				for (int i = 0; i < length; i++)
 				{
@@ -987,7 +987,7 @@ namespace App.Core
 		internal static void CopyDecodedShorts(TiffHeader header, ImGearDIB dib, short[] data, int offset, int length, int row, IGByteOrder byteOrder)
 		{
 			// invert samples stored with white as zero
-			if (header.PhotoInterp == ImGearPhotoInterpretations.WHITE_IS_ZERO)
+			if (header.PhotoInterp == ImGearPhotoInterpretations.WHITEZERO)
 			{
 				for (int i = 0; i < length; i++)
 				{
@@ -1012,7 +1012,7 @@ namespace App.Core
 
 			if (header.PhotoInterp == ImGearPhotoInterpretations.CIELAB)
 			{
-				PixelConverter.b(samplesPerPixel, dib.ChannelDepths, header.Width, data, offset);
+				PixelStorage.b(samplesPerPixel, dib.ChannelDepths, header.Width, data, offset);
 			}
 
 			if (dib.BitsPerChannel == header.BitsPerSample[0])
@@ -1068,7 +1068,7 @@ namespace App.Core
 
 			int samplesPerPixel = header.SamplesPerPixel;
 
-			int rowLength = ((DibBuffer)dib).ct();
+			int rowLength = ((ArrayDIB)dib).ct();
 			int sourceEnd = Math.Min(data.Length, offset + length);
 
 			if (header.BitsPerSample[0] == 16)
@@ -1080,7 +1080,7 @@ namespace App.Core
 			}
 			else
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_INTERNAL, "Operation not defined for this bit depth.");
+				ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "Operation not defined for this bit depth.");
 			}
 		}
 
@@ -1100,7 +1100,7 @@ namespace App.Core
 			int targetOffset = raster.Offset + channelOffset;
 
 			int samplesPerPixel = header.SamplesPerPixel;
-			int rowLength = ((DibBuffer)dib).ct();
+			int rowLength = ((ArrayDIB)dib).ct();
 			int sourceEnd = Math.Min(data.Length, offset + length);
 
 			if (header.BitsPerSample[0] == 8)
@@ -1115,7 +1115,7 @@ namespace App.Core
 				byte[] nibbles = new byte[2];
 				for (int t = 0, s = offset; t < rowLength && s < sourceEnd; t += samplesPerPixel * 2, s++)
 				{
-					BinaryValueHelper.a((short)data[s], nibbles, 0, byteOrder);
+					ByteConverter.WriteInt16((short)data[s], nibbles, 0, byteOrder);
 					target[targetOffset + t] = nibbles[0];
 					target[targetOffset + t + samplesPerPixel] = nibbles[1];
 				}
@@ -1147,7 +1147,7 @@ namespace App.Core
 		internal static void InvertAndReverseFillOrder(TiffHeader header, byte[] data, int offset, int length)
 		{
 			// invert samples stored with white as zero
-			if (header.PhotoInterp == ImGearPhotoInterpretations.WHITE_IS_ZERO)
+			if (header.PhotoInterp == ImGearPhotoInterpretations.WHITEZERO)
 			{
 				for (int i = 0; i < length; i++)
 				{
@@ -1190,7 +1190,7 @@ namespace App.Core
 			TiffHeader header = (TiffHeader)formatHeader;
 			ImGearRasterPage page = null;
 
-			ImGearColorSpace colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Ex);
+			ImGearColorSpace colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Extra);
 			int extraSamples = header.ExtraSamplesInfo != null ? header.ExtraSamplesInfo.Length : 0;
 
 			if (header.SamplesPerPixel == 1 && header.BitsPerSample[0] == 1)
@@ -1199,11 +1199,11 @@ namespace App.Core
 			}
 			else if (header.SamplesPerPixel - extraSamples == 1)
 			{
-				if ((header.PhotoInterp == ImGearPhotoInterpretations.WHITE_IS_ZERO || header.PhotoInterp == ImGearPhotoInterpretations.BLACK_IS_ZERO) && header.BitsPerSample[0] > 8)
+				if ((header.PhotoInterp == ImGearPhotoInterpretations.WHITEZERO || header.PhotoInterp == ImGearPhotoInterpretations.BLACKZERO) && header.BitsPerSample[0] > 8)
 				{
 					colorSpace = CreateColorSpace(ImGearColorSpaceIDs.Gy, header.ExtraSamplesInfo);
 				}
-				else if (header.PhotoInterp == ImGearPhotoInterpretations.BLACK_IS_ZERO || header.PhotoInterp == ImGearPhotoInterpretations.CFA)
+				else if (header.PhotoInterp == ImGearPhotoInterpretations.BLACKZERO || header.PhotoInterp == ImGearPhotoInterpretations.CFA)
 				{
 					colorSpace = CreateColorSpace(ImGearColorSpaceIDs.Gy, header.ExtraSamplesInfo);
 				}
@@ -1213,7 +1213,7 @@ namespace App.Core
 				}
 				else
 				{
-					colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Ex);
+					colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Extra);
 				}
 			}
 			else
@@ -1226,11 +1226,11 @@ namespace App.Core
 							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Gy);
 							if (header.BitsPerSample.Length == 2)
 							{
-								header.BitsPerSample = (int[])ArrayHelper.a((Array)header.BitsPerSample, 1);
+								header.BitsPerSample = (int[])ArrayResizer.Resize((Array)header.BitsPerSample, 1);
 							}
 							if (header.SamplesPerPixel > 2)
 							{
-								ImGearException.ThrowError(ImGearErrorCodes.ERROR_FILE_FORMAT, "Wrong PhotoInterpretation for multi-channel image.", (int)header.PhotoInterp);
+								ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Wrong PhotoInterpretation for multi-channel image.", (int)header.PhotoInterp);
 							}
 						}
 						break;
@@ -1239,35 +1239,35 @@ namespace App.Core
 					case ImGearPhotoInterpretations.LINEAR_RAW:
 						colorSpace = CreateColorSpace(ImGearColorSpaceIDs.RGB, header.ExtraSamplesInfo);
 						break;
-					case ImGearPhotoInterpretations.SEPARATED:
+					case ImGearPhotoInterpretations.CMYK:
 						if (extraSamples == 0)
 						{
 							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.CMYK);
 						}
 						else
 						{
-							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.CMYK | ImGearColorSpaceIDs.Ex);
+							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.CMYK | ImGearColorSpaceIDs.Extra);
 						}
 						break;
 					case ImGearPhotoInterpretations.CIELAB:
 						if (extraSamples == 0)
 						{
-							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.CIELab);
+							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.LAB);
 						}
 						else
 						{
-							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.CIELab | ImGearColorSpaceIDs.Ex);
+							colorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.LAB | ImGearColorSpaceIDs.Extra);
 						}
 						break;
 					default:
-						ImGearException.ThrowError(ImGearErrorCodes.ERROR_FILE_FORMAT, "Wrong PhotoInterpretation for multi-channel image.", (int)header.PhotoInterp);
+						ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Wrong PhotoInterpretation for multi-channel image.", (int)header.PhotoInterp);
 						break;
 				}
 			}
 
 			if (header.PhotoInterp == ImGearPhotoInterpretations.YCBCR && header.Compression != ImGearTIFFCompression.JPEG && header.Compression != ImGearTIFFCompression.JPEG_2)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_UNSUPPORTEDTYPE, "Non-JPEG YCbCr TIFF images are not supported yet.");
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE, "Non-JPEG YCbCr TIFF images are not supported yet.");
 			}
 
 			bool untiledJpeg = header.PhotoInterp == ImGearPhotoInterpretations.CFA && header.BitsPerSample[0] == 16 && header.Compression == ImGearTIFFCompression.JPEG_2;
@@ -1289,12 +1289,12 @@ namespace App.Core
 				header.Tiled = true;
 			}
 
-			((ImGearPage)page).Metadata.Child = (ImGearMetadataNode)header.a();
+			((ImGearPage)page).Metadata.Child = (ImGearMetadataNode)header.Metadata;
 
 			((ImGearPage)page).DIB.ImageResolution = header.Resolution;
 			((ImGearPage)page).Orientation = new ImGearOrientation(header.Orientation);
 
-			ImGearMetadataLeaf profileLeaf = header.a().Children.a(ImGearTIFTagIDs.ICC_PROFILE);
+			ImGearMetadataLeaf profileLeaf = (header.Metadata.Children.LookUp(ImGearTIFTagIDs.ICC_PROFILE) as ImGearMetadataLeaf);
 			if (profileLeaf != null)
 			{
 				try
@@ -1303,7 +1303,7 @@ namespace App.Core
 				}
 				catch (Exception ex)
 				{
-					ImGearWarning.a(ImGearErrorCodes.WARNING_FORMAT, ex.Message);
+					ImGearWarning.Warning(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, ex.Message);
 				}
 			}
 
@@ -1325,7 +1325,7 @@ namespace App.Core
 					extraChannels = CreateAlphaChannels(channelCount);
 				}
 			}
-			if (((ImGearPage)page).DIB is DibBuffer)
+			if (((ImGearPage)page).DIB is ArrayDIB)
 			{
 				((ImGearPage)page).DIB.ExtraChannelInfo = extraChannels;
 			}
@@ -1344,21 +1344,21 @@ namespace App.Core
 			{
 				if (extraSamplesInfo[0] == 1)
 				{
-					result |= ImGearColorSpaceIDs.PA;
+					result |= ImGearColorSpaceIDs.Palette;
 				}
 				else if (extraSamplesInfo[0] == 2)
 				{
-					result |= ImGearColorSpaceIDs.A;
+					result |= ImGearColorSpaceIDs.Alpha;
 				}
 				else
 				{
-					result |= ImGearColorSpaceIDs.Ex;
+					result |= ImGearColorSpaceIDs.Extra;
 				}
 
 				// There is no way to discriminate between extra and alpha+extra by sample info.
 				if (extraSamplesInfo.Length > 1)
 				{
-					result |= ImGearColorSpaceIDs.Ex;
+					result |= ImGearColorSpaceIDs.Extra;
 				}
 			}
 
@@ -1508,7 +1508,7 @@ namespace App.Core
 				if (colorSpaceId == 0 || colorSpaceId == 1 || colorSpaceId == 2 || colorSpaceId == 7 || colorSpaceId == 8)
 				{
 					int components = 3;
-					ImGearColorSpaceIDs spaceId = ImGearColorSpaceIDs.Ex;
+					ImGearColorSpaceIDs spaceId = ImGearColorSpaceIDs.Extra;
 
 					switch (colorSpaceId)
 					{
@@ -1523,7 +1523,7 @@ namespace App.Core
 							components = 4;
 							break;
 						case 7:
-							spaceId = ImGearColorSpaceIDs.CIELab;
+							spaceId = ImGearColorSpaceIDs.LAB;
 							break;
 						case 8:
 							spaceId = ImGearColorSpaceIDs.Gy;
@@ -1538,7 +1538,7 @@ namespace App.Core
 					}
 
 					// convert Lab values from [0 10000] and [-128 127] into [0 65535] and [32767 65535]
-					if (spaceId == ImGearColorSpaceIDs.CIELab)
+					if (spaceId == ImGearColorSpaceIDs.LAB)
 					{
 						color[0] = color[0] * 65535 / 10000;
 						color[1] = color[1] * 255 / 100 + 32767;
@@ -1617,7 +1617,7 @@ namespace App.Core
 
 					if (bookColor == null)
 					{
-						ImGearWarning.a(ImGearErrorCodes.WARNING_BITDEPTH, "Spot color of extra channel is unknown.");
+						ImGearWarning.Warning(ImGearErrorCodes.INVALID_BITCOUNT_FOR_FORMAT, "Spot color of extra channel is unknown.");
 					}
 
 					if (kind == 0 || kind == 1)
@@ -1654,16 +1654,16 @@ namespace App.Core
 
 		public static ImGearResolution ReadResolution(ImGearMetadataTree metadata)
 		{
-			return ReadResolutionWithDefault(metadata, ImGearResolutionUnits.INCH);
+			return ReadResolutionWithDefault(metadata, ImGearResolutionUnits.INCHES);
 		}
 
 		public static ImGearResolution ReadResolutionWithDefault(ImGearMetadataTree metadata, ImGearResolutionUnits defaultUnits)
 		{
-			ImGearResolution resolution = new ImGearResolution(ImGearResolutionUnits.NONE);
+			ImGearResolution resolution = new ImGearResolution(ImGearResolutionUnits.NO_ABS);
 
 			TiffResolutionUnits tiffUnits = default(TiffResolutionUnits);
 
-			ImGearMetadataLeaf leaf = LookUpTagLeaf(metadata, ImGearTIFTagIDs.RESOLUTION_UNIT);
+			ImGearMetadataLeaf leaf = LookUpTagLeaf(metadata, ImGearTIFTagIDs.RES_UNIT);
 			if (leaf != null)
 			{
 				if (leaf.Data is short)
@@ -1682,15 +1682,15 @@ namespace App.Core
 			}
 
 			resolution.Units =
-				(tiffUnits == TiffResolutionUnits.NO_CENT) ? ImGearResolutionUnits.CENTIMETER :
-				(tiffUnits == TiffResolutionUnits.INCH) ? ImGearResolutionUnits.INCH :
-				(tiffUnits == TiffResolutionUnits.NO_ABS) ? ImGearResolutionUnits.NONE :
+				(tiffUnits == TiffResolutionUnits.NO_CENT) ? ImGearResolutionUnits.CENTIMETERS :
+				(tiffUnits == TiffResolutionUnits.INCH) ? ImGearResolutionUnits.INCHES :
+				(tiffUnits == TiffResolutionUnits.NO_ABS) ? ImGearResolutionUnits.NO_ABS :
 				defaultUnits;
 
 			resolution.XNumerator = resolution.YNumerator = 0;
 			resolution.XDenominator = resolution.YDenominator = 1;
 
-			leaf = LookUpTagLeaf(metadata, ImGearTIFTagIDs.X_RESOLUTION);
+			leaf = LookUpTagLeaf(metadata, ImGearTIFTagIDs.X_RES);
 			if (leaf != null)
 			{
 				if (leaf.Data is ImGearRationalInt)
@@ -1716,7 +1716,7 @@ namespace App.Core
 				}
 			}
 
-			leaf = LookUpTagLeaf(metadata, ImGearTIFTagIDs.Y_RESOLUTION);
+			leaf = LookUpTagLeaf(metadata, ImGearTIFTagIDs.Y_RES);
 			if (leaf != null)
 			{
 				if (leaf.Data is ImGearRationalInt)
@@ -1747,7 +1747,7 @@ namespace App.Core
 			{
 				resolution.XNumerator = resolution.YNumerator = 0;
 				resolution.XDenominator = resolution.YDenominator = 1;
-				resolution.Units = ImGearResolutionUnits.NONE;
+				resolution.Units = ImGearResolutionUnits.NO_ABS;
 			}
 
 			return resolution;
@@ -1768,7 +1768,7 @@ namespace App.Core
 
 			if (compression == ImGearCompressions.NONE)
 			{
-				compression = ImGearCompressions.UNCOMPRESSED;
+				compression = ImGearCompressions.NONE;
 			}
 
 			IGDetectData detectData = new IGDetectData();
@@ -1779,7 +1779,7 @@ namespace App.Core
 			}
 			else
 			{
-				IGByteOrder byteOrder = options.BigEndian ? IGByteOrder.MOTOROLA : IGByteOrder.INTEL;
+				IGByteOrder byteOrder = options.BigEndian ? IGByteOrder.BIG_ENDIAN : IGByteOrder.LITTLE_ENDIAN;
 				TiffFileReader fileHeader = new TiffFileReader(byteOrder);
 				fileHeader.Write(stream);
 			}
@@ -1812,7 +1812,7 @@ namespace App.Core
 				ImGearRasterPage thumbnail = null;
 				if (saveOptions != null)
 				{
-					thumbnail = Codecs.RasterFormatBase.a((ImGearPage)page, saveOptions.Thumbnail);
+					thumbnail = Codecs.RasterFormatBase.MakeThumbnail((ImGearPage)page, saveOptions.Thumbnail);
 				}
 				if (thumbnail != null)
 				{
@@ -1821,7 +1821,7 @@ namespace App.Core
 					pageCount++;
 					newPageCount++;
 
-					ifdOffset = WritePageImage(thumbnail, stream, pageNum, newPageCount, ImGearCompressions.UNCOMPRESSED, options, 0, false, ImGearSaveOptions.a);
+					ifdOffset = WritePageImage(thumbnail, stream, pageNum, newPageCount, ImGearCompressions.NONE, options, 0, false, ImGearSaveOptions.Default);
 					LinkIfd(stream, pageNum, pageCount, ifdOffset, ImGearSavingModes.APPEND);
 				}
 			}
@@ -1845,12 +1845,12 @@ namespace App.Core
 			}
 			else
 			{
-				convInfo = base.a(page, frmtOptions, compression, saveOptions);
+				convInfo = base.GetSavingParams(page, frmtOptions, compression, saveOptions);
 			}
 
 			if (convInfo == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.ERROR_COMPRESSION, "The image is incompatible with the output format and/or compression.", 20, (int)compression);
+				ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 20, (int)compression);
 			}
 
 			using (convInfo)
@@ -1891,11 +1891,11 @@ namespace App.Core
 						}
 						else if (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.EXIF)
 						{
-							source = userMetadata.Children.a((ImGearTIFTagIDs)(int)ImGearMetadataFormats.TIF);
+							source = (userMetadata.Children.LookUp((ImGearTIFTagIDs)(int)ImGearMetadataFormats.TIF) as ImGearMetadataTree);
 						}
-						else if (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.JPEG)
+						else if (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.JPG)
 						{
-							source = userMetadata.Children.a(new Enum[] { ImGearJPEGTagIDs.APP1, (ImGearTIFTagIDs)(int)ImGearMetadataFormats.TIF });
+							source = (userMetadata.Children.LookUp(new Enum[] { ImGearJPEGTagIDs.APP1, (ImGearTIFTagIDs)(int)ImGearMetadataFormats.TIF }) as ImGearMetadataTree);
 						}
 						if (source != null)
 						{
@@ -1907,7 +1907,7 @@ namespace App.Core
 						exifTree = ExifMetadataHandler.CreateExifRoot();
 					}
 
-					ImGearMetadataTree exifHeader = exifTree.Children.a(ImGearEXIFTagIDs.EXIF_IFD);
+					ImGearMetadataTree exifHeader = (exifTree.Children.LookUp(ImGearEXIFTagIDs.EXIF_IFD) as ImGearMetadataTree);
 					if (exifHeader == null)
 					{
 						exifHeader = ExifMetadataHandler.CreateExifHeader();
@@ -1925,21 +1925,21 @@ namespace App.Core
 					{
 						ImGearMetadataTree xmpCopy = ((ImGearMetadataNode)xmpTree).Clone() as ImGearMetadataTree;
 						XmpCodec.SetFormatMimeType(xmpCopy, ImGearFormats.TIF);
-						XmpCodec.CopyTiffProperties(xmpCopy, header.a());
+						XmpCodec.CopyTiffProperties(xmpCopy, header.Metadata);
 						if (exifIfd != null)
 						{
 							XmpCodec.CopyExifProperties(xmpCopy, exifIfd);
 						}
 						byte[] xmpData = XmpCodec.SerializeXmp(xmpCopy);
-						header.a().Children.Remove(700);
+						header.Metadata.Children.Remove(700);
 						if (xmpData != null)
 						{
-							ImGearMetadataLeaf xmpLeaf = new ImGearMetadataLeaf(ImGearMetadataFormats.XMP, 700, xmpData, ImGearNativeDataTypes.INT8U, false);
-							header.a().Children.AddOrdered(xmpLeaf);
+							ImGearMetadataLeaf xmpLeaf = new ImGearMetadataLeaf(ImGearMetadataFormats.XMP, 700, xmpData, ImGearNativeDataTypes.UINT8, false);
+							header.Metadata.Children.AddOrdered(xmpLeaf);
 						}
 					}
 				}
-				header.a().Children.Sort();
+				header.Metadata.Children.Sort();
 
 				if (!options.ImageBeforeIFD)
 				{
@@ -1947,13 +1947,13 @@ namespace App.Core
 					ifdPosition += ifdPosition - ((ifdPosition >> 1) << 1);
 					stream.Seek(ifdPosition, IGSeekOrigin.BEGIN);
 					ifdOffset = (int)ifdPosition;
-					int ifdSize = ExifMetadataHandler.ComputeLayoutSize(header.a(), exifIfd, interopIfd, gpsIfd, (int)ifdPosition);
+					int ifdSize = ExifMetadataHandler.ComputeLayoutSize(header.Metadata, exifIfd, interopIfd, gpsIfd, (int)ifdPosition);
 					stream.Seek(ifdSize, IGSeekOrigin.CURRENT);
 					this.a(page, stream, header, convInfo);
 					long endPosition = stream.Position;
 					header.UpdatePixelInfoInMetadata(tiffStartOffset);
 					stream.Seek(ifdPosition, IGSeekOrigin.BEGIN);
-					WriteIfds(stream, header.a(), exifIfd, interopIfd, gpsIfd, tiffStartOffset);
+					WriteIfds(stream, header.Metadata, exifIfd, interopIfd, gpsIfd, tiffStartOffset);
 					stream.Seek(endPosition, IGSeekOrigin.BEGIN);
 				}
 				else
@@ -1962,10 +1962,10 @@ namespace App.Core
 					uint ifdPosition = (uint)stream.Position;
 					ifdPosition += ifdPosition - ((ifdPosition >> 1) << 1);
 					stream.Seek(ifdPosition, IGSeekOrigin.BEGIN);
-					ExifMetadataHandler.ComputeLayoutSize(header.a(), exifIfd, interopIfd, gpsIfd, (int)ifdPosition);
+					ExifMetadataHandler.ComputeLayoutSize(header.Metadata, exifIfd, interopIfd, gpsIfd, (int)ifdPosition);
 					header.UpdatePixelInfoInMetadata(tiffStartOffset);
 					ifdOffset = (int)ifdPosition;
-					WriteIfds(stream, header.a(), exifIfd, interopIfd, gpsIfd, tiffStartOffset);
+					WriteIfds(stream, header.Metadata, exifIfd, interopIfd, gpsIfd, tiffStartOffset);
 				}
 			}
 			return ifdOffset;
@@ -2000,7 +2000,7 @@ namespace App.Core
 		{
 			bool firstPage = pageNum == 0;
 			stream.Seek(4, IGSeekOrigin.BEGIN);
-			int nextIfd = stream.b9();
+			int nextIfd = stream.ReadInt32();
 
 			if (saveMode == ImGearSavingModes.INSERT)
 			{
@@ -2039,7 +2039,7 @@ namespace App.Core
 			}
 
 			stream.Seek(-4, IGSeekOrigin.CURRENT);
-			stream.be(ifdOffset);
+			stream.WriteInt32(ifdOffset);
 
 			if (saveMode == ImGearSavingModes.OVERWRITE && nextIfd != 0)
 			{
@@ -2050,7 +2050,7 @@ namespace App.Core
 			stream.Seek(ifdOffset, IGSeekOrigin.BEGIN);
 			TiffIfd.SkipIFD(stream);
 			stream.Seek(-4, IGSeekOrigin.CURRENT);
-			stream.be(nextIfd);
+			stream.WriteInt32(nextIfd);
 		}
 
 		/// <summary>
@@ -2077,7 +2077,7 @@ namespace App.Core
 			pageNumber[1] = (ushort)totalPages;
 
 			stream.Seek(4, IGSeekOrigin.BEGIN);
-			int ifdOffset = stream.b9();
+			int ifdOffset = stream.ReadInt32();
 
 			for (int i = 0; i < totalPages; i++)
 			{
@@ -2100,7 +2100,7 @@ namespace App.Core
 					return factory.Create(dib, header, stream, convInfo, writer);
 				}
 			}
-			ImGearException.ThrowError(ImGearErrorCodes.ERROR_BADFILEFORMAT, "Can't find TIFF pixel codec: " + type.ToString() + ".");
+			ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Can't find TIFF pixel codec: " + type.ToString() + ".");
 			return null;
 		}
 
@@ -2116,23 +2116,23 @@ namespace App.Core
 			stream.Seek(0, IGSeekOrigin.BEGIN);
 
 			reader.Read(stream, true);
-			if (reader.cb() < 2)
+			if (reader.PageCount < 2)
 			{
 				return null;
 			}
 
 			TiffHeader header = new TiffHeader();
-			stream.Seek(reader.m(0), IGSeekOrigin.BEGIN);
+			stream.Seek(reader.GetPageOffset(0), IGSeekOrigin.BEGIN);
 			header.Read(stream, (TiffOptions)frmtOptions, new ImGearLoadOptions());
 
 			header.options = (TiffOptions)frmtOptions;
-			ImGearMetadataNode exifNode = header.a().Children.LookUp(1100);
+			ImGearMetadataNode exifNode = header.Metadata.Children.LookUp(1100);
 			if (exifNode == null)
 			{
 				return null;
 			}
 
-			stream.Seek(reader.m(1), IGSeekOrigin.BEGIN);
+			stream.Seek(reader.GetPageOffset(1), IGSeekOrigin.BEGIN);
 			thumbnail = new ExifMetadataHandler.ThumbnailDecoder();
 			thumbnail.Read(stream);
 			return thumbnail;
@@ -2163,15 +2163,15 @@ namespace App.Core
 			switch (resolution.Units)
 			{
 				case ImGearResolutionUnits.FOOT:
-					resolution.ConvertUnits(ImGearResolutionUnits.INCH);
+					resolution.ConvertUnits(ImGearResolutionUnits.INCHES);
 					break;
-				case ImGearResolutionUnits.METER:
+				case ImGearResolutionUnits.METERS:
 				case ImGearResolutionUnits.MILLIMETER:
-					resolution.ConvertUnits(ImGearResolutionUnits.CENTIMETER);
+					resolution.ConvertUnits(ImGearResolutionUnits.CENTIMETERS);
 					break;
-				case ImGearResolutionUnits.NONE:
-				case ImGearResolutionUnits.INCH:
-				case ImGearResolutionUnits.CENTIMETER:
+				case ImGearResolutionUnits.NO_ABS:
+				case ImGearResolutionUnits.INCHES:
+				case ImGearResolutionUnits.CENTIMETERS:
 					break;
 			}
 		}
@@ -2183,9 +2183,9 @@ namespace App.Core
 		{
 			switch (units)
 			{
-				case ImGearResolutionUnits.CENTIMETER:
+				case ImGearResolutionUnits.CENTIMETERS:
 					return ImGearTIFFResolutionUnit.Centimeter;
-				case ImGearResolutionUnits.INCH:
+				case ImGearResolutionUnits.INCHES:
 					return ImGearTIFFResolutionUnit.Inch;
 				default:
 					return ImGearTIFFResolutionUnit.NoAbsoluteUnit;
@@ -2197,19 +2197,19 @@ namespace App.Core
 			// TIFF type, ImageGear type, size of one value in bytes
 			id = new TypeMapping[]
 			{
-				new TypeMapping(TiffDataTypes.BYTE, ImGearNativeDataTypes.INT8U, 1),
-				new TypeMapping(TiffDataTypes.ASCII, ImGearNativeDataTypes.ASCII, 1),
-				new TypeMapping(TiffDataTypes.SHORT, ImGearNativeDataTypes.INT16U, 2),
-				new TypeMapping(TiffDataTypes.LONG, ImGearNativeDataTypes.INT32U, 4),
-				new TypeMapping(TiffDataTypes.RATIONAL, ImGearNativeDataTypes.RATIONAL, 8),
+				new TypeMapping(TiffDataTypes.BYTE, ImGearNativeDataTypes.UINT8, 1),
+				new TypeMapping(TiffDataTypes.ASCII, ImGearNativeDataTypes.STRING, 1),
+				new TypeMapping(TiffDataTypes.SHORT, ImGearNativeDataTypes.UINT16, 2),
+				new TypeMapping(TiffDataTypes.LONG, ImGearNativeDataTypes.UINT32, 4),
+				new TypeMapping(TiffDataTypes.RATIONAL, ImGearNativeDataTypes.RATIONAL_UINT32, 8),
 				new TypeMapping(TiffDataTypes.SBYTE, ImGearNativeDataTypes.INT8, 1),
-				new TypeMapping(TiffDataTypes.UNDEFINED, ImGearNativeDataTypes.INT8U, 1),
+				new TypeMapping(TiffDataTypes.UNDEFINED, ImGearNativeDataTypes.UINT8, 1),
 				new TypeMapping(TiffDataTypes.SSHORT, ImGearNativeDataTypes.INT16, 2),
 				new TypeMapping(TiffDataTypes.SLONG, ImGearNativeDataTypes.INT32, 4),
-				new TypeMapping(TiffDataTypes.SRATIONAL, ImGearNativeDataTypes.SRATIONAL, 8),
+				new TypeMapping(TiffDataTypes.SRATIONAL, ImGearNativeDataTypes.RATIONAL_INT32, 8),
 				new TypeMapping(TiffDataTypes.FLOAT, ImGearNativeDataTypes.FLOAT, 4),
 				new TypeMapping(TiffDataTypes.DOUBLE, ImGearNativeDataTypes.DOUBLE, 8),
-				new TypeMapping(TiffDataTypes.UNDEFINED, ImGearNativeDataTypes.IGARRAY, 1)
+				new TypeMapping(TiffDataTypes.UNDEFINED, ImGearNativeDataTypes.RAW_DATA, 1)
 			};
 		}
 
@@ -2241,7 +2241,7 @@ namespace App.Core
 			{
 				this.b = 18761;
 				ik = 0;
-				this.b = (byteOrder == IGByteOrder.INTEL) ? (short)18761 : (short)19789;
+				this.b = (byteOrder == IGByteOrder.LITTLE_ENDIAN) ? (short)18761 : (short)19789;
 				this.c = 42;
 			}
 
@@ -2253,21 +2253,21 @@ namespace App.Core
 			public void ReadHeader(EndianStream stream)
 			{
 				// Headers are always two bytes, so endianness doesn't matter
-				stream.a(IGByteOrder.INTEL);
-				this.b = stream.a();
+				stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
+				this.b = stream.ReadInt16();
 				if (this.b != 18761)
 				{
 					if (this.b == 19789)
 					{
-						stream.a(IGByteOrder.MOTOROLA);
+						stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 					}
 					else
 					{
-						ImGearException.ThrowError(ImGearErrorCodes.ERROR_FILE_FORMAT);
+						ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT);
 					}
 				}
 
-				this.c = stream.a();
+				this.c = stream.ReadInt16();
 			}
 
 			public void Read(EndianStream stream, bool SkipNonImagePages, int MaxPagesToParse)
@@ -2275,18 +2275,18 @@ namespace App.Core
 				ReadHeader(stream);
 
 				long position = stream.Position;
-				base.a = ReadPageOffsets(stream, SkipNonImagePages, false, true, MaxPagesToParse);
+				base.pageOffsets = ReadPageOffsets(stream, SkipNonImagePages, false, true, MaxPagesToParse);
 				stream.Seek(position, IGSeekOrigin.BEGIN);
 
-				if (base.a.Length == 0)
+				if (base.pageOffsets.Length == 0)
 				{
-					base.a = ReadPageOffsets(stream, SkipNonImagePages, true, true, MaxPagesToParse);
+					base.pageOffsets = ReadPageOffsets(stream, SkipNonImagePages, true, true, MaxPagesToParse);
 				}
 			}
 
 			int[] ReadPageOffsets(EndianStream stream, bool skipNonImagePages, bool allowThumbnail, bool allowAlpha, int maxPages)
 			{
-				uint ifdOffset = (uint)stream.b9();
+				uint ifdOffset = (uint)stream.ReadInt32();
 
 				ArrayList offsets = new ArrayList();
 
@@ -2330,24 +2330,24 @@ namespace App.Core
 
 			public void GetMetadata()
 			{
-				base.a(new ImGearMetadataTree(ImGearMetadataFormats.TIF, (int)ImGearMetadataFormats.TIF));
+				base.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.TIF, (int)ImGearMetadataFormats.TIF);
 				// retain the byte order and the signature in the metadata
-				base.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 59937, this.b, ImGearNativeDataTypes.INT16U, true));
-				base.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 59938, this.c, ImGearNativeDataTypes.INT16U, true));
+				base.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 59937, this.b, ImGearNativeDataTypes.UINT16, true));
+				base.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 59938, this.c, ImGearNativeDataTypes.UINT16, true));
 			}
 
 			public void Write(EndianStream stream)
 			{
 				// set the stream byte order to the one of the header
-				IGByteOrder byteOrder = (this.b == 18761 ? IGByteOrder.INTEL : IGByteOrder.MOTOROLA);
-				stream.a(byteOrder);
+				IGByteOrder byteOrder = (this.b == 18761 ? IGByteOrder.LITTLE_ENDIAN : IGByteOrder.BIG_ENDIAN);
+				stream.ByteOrder = byteOrder;
 
-				stream.b(this.b);
-				stream.b((short)42);
+				stream.WriteInt16(this.b);
+				stream.WriteInt16((short)42);
 
 				int firstIfdOffset = 0;
 				// the offset to the first IFD; overwritten later
-				stream.be(firstIfdOffset);
+				stream.WriteInt32(firstIfdOffset);
 			}
 		}
 
@@ -2362,7 +2362,7 @@ namespace App.Core
 			/// <param name="tag">The tag to look for</param>
 			public ImGearMetadataLeaf LookUpTag(ImGearTIFTagIDs tag)
 			{
-				return (ImGearMetadataLeaf)(base.a().Children.LookUp((int)tag));
+				return (ImGearMetadataLeaf)(base.Metadata.Children.LookUp((int)tag));
 			}
 
 			/// <summary>
@@ -2370,36 +2370,36 @@ namespace App.Core
 			/// </summary>
 			public ImGearMetadataNode LookUpNode(ImGearTIFTagIDs tag)
 			{
-				return base.a().Children.LookUp((int)tag);
+				return base.Metadata.Children.LookUp((int)tag);
 			}
 
 			void ReadExifIfd(EndianStream stream, int tiffStartOffset)
 			{
-				ImGearMetadataNode exifNode = base.a().Children.LookUp(34665);
+				ImGearMetadataNode exifNode = base.Metadata.Children.LookUp(34665);
 				if (exifNode != null && exifNode is ImGearMetadataLeaf)
 				{
 					long position = stream.Position;
-					IGByteOrder byteOrder = stream.a();
+					IGByteOrder byteOrder = stream.ByteOrder;
 
 					ExifMetadataHandler exif = new ExifMetadataHandler(tiffStartOffset);
-					exif.ExifTree = base.a();
+					exif.ExifTree = base.Metadata;
 					exif.ReadSubTrees(stream);
 
 					//restore byte order and stream pointer
 					stream.Seek(position, IGSeekOrigin.BEGIN);
-					stream.a(byteOrder);
+					stream.ByteOrder = byteOrder;
 				}
 			}
 
 			void ExpandTag(EndianStream stream, ImGearTIFTagIDs tag)
 			{
-				ImGearMetadataNode node = base.a().Children.LookUp((int)tag);
+				ImGearMetadataNode node = base.Metadata.Children.LookUp((int)tag);
 				byte[] data;
 				if (node != null && node is ImGearMetadataLeaf)
 				{
 					ImGearMetadataLeaf leaf = (ImGearMetadataLeaf)node;
 					long position = stream.Position;
-					IGByteOrder byteOrder = stream.a();
+					IGByteOrder byteOrder = stream.ByteOrder;
 					switch (tag)
 					{
 						case ImGearTIFTagIDs.SUB_IFDS:
@@ -2426,7 +2426,7 @@ namespace App.Core
 									if (subIfd != null && subIfd.Children.Count > 0)
 									{
 										((ImGearMetadataNode)subIfd).Tag = 330;
-										base.a().Children.Add(subIfd);
+										base.Metadata.Children.Add(subIfd);
 										if (!found)
 										{
 											found = true;
@@ -2437,11 +2437,11 @@ namespace App.Core
 
 							if (found)
 							{
-								base.a().Children.Remove(leaf);
+								base.Metadata.Children.Remove(leaf);
 							}
-							else if ((ImGearNativeDataTypes)leaf.NativeType == ImGearNativeDataTypes.NONE)
+							else if ((ImGearNativeDataTypes)leaf.NativeType == ImGearNativeDataTypes.UNKNOWN)
 							{
-								leaf.NativeType = ImGearNativeDataTypes.INT8U;
+								leaf.NativeType = ImGearNativeDataTypes.UINT8;
 							}
 							break;
 						case ImGearTIFTagIDs.XMP:
@@ -2455,42 +2455,42 @@ namespace App.Core
 									{
 										((ImGearMetadataNode)xmpTree).Format = ImGearMetadataFormats.TIF;
 										((ImGearMetadataNode)xmpTree).Tag = 700;
-										base.a().Children.Remove(leaf);
-										base.a().Children.AddOrdered(xmpTree);
+										base.Metadata.Children.Remove(leaf);
+										base.Metadata.Children.AddOrdered(xmpTree);
 									}
 								}
 							}
 							break;
-						case ImGearTIFTagIDs.PHOTOSHOP_IRB:
+						case ImGearTIFTagIDs.PHOTOSHOP_RESOURCES:
 							if (leaf.Data is Array)
 							{
 								data = (byte[])leaf.Data;
-								EndianStream resourceStream = EndianStream.a(data, 0, data.Length, IGStreamAccess.ReadOnly);
+								EndianStream resourceStream = EndianStream.OpenBuffer(data, 0, data.Length, IGStreamAccess.READ);
 								ImGearMetadataTree resources = ImageResourceCodec.ReadImageResources(resourceStream, ImGearMetadataFormats.TIF, 34377, data.Length);
 								if (resources != null)
 								{
-									base.a().Children.Remove(leaf);
-									base.a().Children.Add(resources);
+									base.Metadata.Children.Remove(leaf);
+									base.Metadata.Children.Add(resources);
 								}
 							}
 							break;
-						case ImGearTIFTagIDs.IPTC:
+						case ImGearTIFTagIDs.IPTC_NAA:
 							if (leaf.Data is byte[])
 							{
 								data = (byte[])leaf.Data;
-								EndianStream iptcStream = EndianStream.a(data, 0, data.Length, IGStreamAccess.ReadOnly);
+								EndianStream iptcStream = EndianStream.OpenBuffer(data, 0, data.Length, IGStreamAccess.READ);
 								ImGearMetadataTree iptc = MetadataSerializer.ReadMetadata(iptcStream, ImGearMetadataFormats.TIF, 33723);
 								if (iptc != null)
 								{
 									//swap leaf with subtree
-									base.a().Children.Remove(leaf);
-									base.a().Children.Add(iptc);
+									base.Metadata.Children.Remove(leaf);
+									base.Metadata.Children.Add(iptc);
 								}
 							}
 							break;
 					}
 					stream.Seek(position, IGSeekOrigin.BEGIN);
-					stream.a(byteOrder);
+					stream.ByteOrder = byteOrder;
 				}
 			}
 
@@ -2504,7 +2504,7 @@ namespace App.Core
 					Compression = (ImGearTIFFCompression)(int)ToUInt(leaf.Data);
 				}
 
-				leaf = LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT);
+				leaf = LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE);
 				if (leaf != null)
 				{
 					if ((ToUInt(leaf.Data) > 0 && Compression == ImGearTIFFCompression.JPEG) || Compression == ImGearTIFFCompression.JPEG_2)
@@ -2529,27 +2529,27 @@ namespace App.Core
 					ifd.UpdateFromSubIFD(stream, subIfd);
 				}
 
-				base.a(ifd.ReadData(stream));
+				base.Metadata = ifd.ReadData(stream);
 
 				ExpandTag(stream, ImGearTIFTagIDs.SUB_IFDS);
 				ReadExifIfd(stream, (int)ifd.TiffStartOffset);
-				ExpandTag(stream, ImGearTIFTagIDs.PHOTOSHOP_IRB);
-				ExpandTag(stream, ImGearTIFTagIDs.IPTC);
+				ExpandTag(stream, ImGearTIFTagIDs.PHOTOSHOP_RESOURCES);
+				ExpandTag(stream, ImGearTIFTagIDs.IPTC_NAA);
 				if (loadOptions.ParseXMP)
 				{
 					ExpandTag(stream, ImGearTIFTagIDs.XMP);
 				}
 
-				if (base.a().Children.a(ImGearTIFTagIDs.IPTC) == null)
+				if (base.Metadata.Children.LookUp(ImGearTIFTagIDs.IPTC_NAA) == null)
 				{
-					ImGearMetadataNodeList children = base.a().Children;
-					ImGearMetadataTree iptc = children.a(new Enum[] { ImGearTIFTagIDs.PHOTOSHOP_IRB, ImGearPHOTOSHOPTagIDs.IPTC_NAA, ImGearPHOTOSHOPTagIDs.IPTC_NAA });
+					ImGearMetadataNodeList children = base.Metadata.Children;
+					ImGearMetadataTree iptc = children.LookUp(new Enum[] { ImGearTIFTagIDs.PHOTOSHOP_RESOURCES, ImGearPHOTOSHOPTagIDs.IPTC_NAA, ImGearPHOTOSHOPTagIDs.IPTC_NAA });
 					if (iptc != null)
 					{
 						ImGearMetadataTree copy = ((ImGearMetadataNode)iptc).Clone() as ImGearMetadataTree;
 						((ImGearMetadataNode)copy).Format = ImGearMetadataFormats.TIF;
 						((ImGearMetadataNode)copy).Tag = 33723;
-						base.a().Children.Add(copy);
+						base.Metadata.Children.Add(copy);
 					}
 				}
 
@@ -2600,23 +2600,23 @@ namespace App.Core
 			{
 				if (Compression == ImGearTIFFCompression.JPEG && stream != null)
 				{
-					IGByteOrder byteOrder = stream.a();
+					IGByteOrder byteOrder = stream.ByteOrder;
 					int[] offsets;
 					ImGearMetadataLeaf leaf = LookUpTag(ImGearTIFTagIDs.STRIP_OFFSETS);
 					if (leaf != null)
 					{
 						offsets = ToIntArray(leaf.Data);
-						stream.a(IGByteOrder.MOTOROLA);
+						stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 						// no table offsets and a full JPEG stream starting with SOI
-						if (LookUpTag(ImGearTIFTagIDs.JPEG_QTABLES) == null &&
-							LookUpTag(ImGearTIFTagIDs.JPEG_ACTABLES) == null &&
-							LookUpTag(ImGearTIFTagIDs.JPEG_DCTABLES) == null &&
+						if (LookUpTag(ImGearTIFTagIDs.JPEG_Q_TABLES) == null &&
+							LookUpTag(ImGearTIFTagIDs.JPEG_AC_TABLES) == null &&
+							LookUpTag(ImGearTIFTagIDs.JPEG_DC_TABLES) == null &&
 							IsJpegMarkerAt(stream, offsets[0]))
 						{
 							Compression = ImGearTIFFCompression.JPEG_2;
 						}
-						stream.a(byteOrder);
+						stream.ByteOrder = byteOrder;
 					}
 				}
 			}
@@ -2631,7 +2631,7 @@ namespace App.Core
 					ReadJpegInterchangeTables(stream, 0);
 
 					StripOffsets = GetStripOffsets(JPEGInterchangeFormat);
-					Resolution = ReadResolution(base.a());
+					Resolution = ReadResolution(base.Metadata);
 				}
 				else
 				{
@@ -2663,7 +2663,7 @@ namespace App.Core
 
 			public void Read(EndianStream stream, Codecs.FormatOptions frmtOptions, ImGearMetadataTree metadata, int tiffStartOffset)
 			{
-				base.a(metadata);
+				base.Metadata = metadata;
 				InitFieldsFromMetadata((TiffOptions)frmtOptions, stream);
 
 				if (Width == 0 || Height == 0)
@@ -2682,13 +2682,13 @@ namespace App.Core
 				if (leaf == null)
 				{
 					Compression =
-						(options.MissingCompression == ImGearCompressions.UNCOMPRESSED) ? ImGearTIFFCompression.Uncompressed :
-						(options.MissingCompression == ImGearCompressions.CCITTFAX1) ? ImGearTIFFCompression.CCITT_1D :
-						(options.MissingCompression == ImGearCompressions.CCITTFAX3) ? ImGearTIFFCompression.GROUP_3 :
-						(options.MissingCompression == ImGearCompressions.CCITTFAX4) ? ImGearTIFFCompression.GROUP_4 :
+						(options.MissingCompression == ImGearCompressions.NONE) ? ImGearTIFFCompression.Uncompressed :
+						(options.MissingCompression == ImGearCompressions.HUFFMAN) ? ImGearTIFFCompression.CCITT_1D :
+						(options.MissingCompression == ImGearCompressions.CCITT_G3) ? ImGearTIFFCompression.GROUP_3 :
+						(options.MissingCompression == ImGearCompressions.CCITT_G4) ? ImGearTIFFCompression.GROUP_4 :
 						(options.MissingCompression == ImGearCompressions.LZW) ? ImGearTIFFCompression.LZW :
 						(options.MissingCompression == ImGearCompressions.JPEG) ? ImGearTIFFCompression.JPEG :
-						(options.MissingCompression == ImGearCompressions.RLEW) ? ImGearTIFFCompression.Packbits :
+						(options.MissingCompression == ImGearCompressions.PACKED_BITS) ? ImGearTIFFCompression.Packbits :
 						(options.MissingCompression == ImGearCompressions.DEFLATE) ? ImGearTIFFCompression.Deflate :
 						(ImGearTIFFCompression)(int)(ushort)(short)(int)options.MissingCompression;
 				}
@@ -2746,7 +2746,7 @@ namespace App.Core
 				{
 					Width = (int)ToUInt(leaf.Data);
 				}
-				leaf = LookUpTag(ImGearTIFTagIDs.IMAGE_LENGTH);
+				leaf = LookUpTag(ImGearTIFTagIDs.IMAGE_HEIGHT);
 				if (leaf != null)
 				{
 					Height = (int)ToUInt(leaf.Data);
@@ -2757,26 +2757,26 @@ namespace App.Core
 					// JPEG streams carry the size themselves
 					if (Compression != ImGearTIFFCompression.JPEG && Compression != ImGearTIFFCompression.JPEG_2)
 					{
-						ImGearException.ThrowError(ImGearErrorCodes.ERROR_INVALID_PAGE_SIZE, "", Width, Height);
+						ImGearException.ThrowError(ImGearErrorCodes.INVALID_IMAGE_DIMENSIONS, "", Width, Height);
 					}
 				}
 
-				if (LookUpTag(ImGearTIFTagIDs.TILE_WIDTH) != null && LookUpTag(ImGearTIFTagIDs.TILE_LENGTH) != null)
+				if (LookUpTag(ImGearTIFTagIDs.TILE_WIDTH) != null && LookUpTag(ImGearTIFTagIDs.TILE_HEIGHT) != null)
 				{
 					Tiled = true;
 					leaf = LookUpTag(ImGearTIFTagIDs.TILE_WIDTH);
 					TileWidth = (int)ToUInt(leaf.Data);
-					leaf = LookUpTag(ImGearTIFTagIDs.TILE_LENGTH);
+					leaf = LookUpTag(ImGearTIFTagIDs.TILE_HEIGHT);
 					TileHeight = (int)ToUInt(leaf.Data);
 
 					if (TileWidth == 0 || TileHeight == 0)
 					{
-						ImGearException.ThrowError(ImGearErrorCodes.ERROR_INVALID_TILE_SIZE, "", Width, Height);
+						ImGearException.ThrowError(ImGearErrorCodes.INVALID_IMAGE_TILE_DIMENSIONS, "", Width, Height);
 					}
 				}
 
 				// default to 1 sample per pixel
-				leaf = LookUpTag(ImGearTIFTagIDs.SAMPLE_PER_PIXEL);
+				leaf = LookUpTag(ImGearTIFTagIDs.SAMPLES_PER_PIXEL);
 				if (leaf != null)
 				{
 					SamplesPerPixel = ToInt(leaf.Data);
@@ -2855,7 +2855,7 @@ namespace App.Core
 					}
 				}
 
-				leaf = LookUpTag(ImGearTIFTagIDs.PHOTOMETRIC_INTERPRETATION);
+				leaf = LookUpTag(ImGearTIFTagIDs.PHOTO_INTERP);
 				if (leaf != null)
 				{
 					PhotoInterp = (ImGearPhotoInterpretations)(short)ToInt(leaf.Data);
@@ -2882,7 +2882,7 @@ namespace App.Core
 						case ImGearTIFFCompression.GROUP_3:
 						case ImGearTIFFCompression.GROUP_4:
 							// This field does not appear in TIFF Class F
-							PhotoInterp = ImGearPhotoInterpretations.WHITE_IS_ZERO;
+							PhotoInterp = ImGearPhotoInterpretations.WHITEZERO;
 							break;
 						case ImGearTIFFCompression.JPEG:
 							if (SamplesPerPixel > 1)
@@ -2891,14 +2891,14 @@ namespace App.Core
 							}
 							else
 							{
-								PhotoInterp = ImGearPhotoInterpretations.BLACK_IS_ZERO;
+								PhotoInterp = ImGearPhotoInterpretations.BLACKZERO;
 							}
 							break;
 					}
 				}
 
 				// 3 color bands cannot be CMYK
-				if (PhotoInterp == ImGearPhotoInterpretations.SEPARATED && SamplesPerPixel == 3)
+				if (PhotoInterp == ImGearPhotoInterpretations.CMYK && SamplesPerPixel == 3)
 				{
 					PhotoInterp = ImGearPhotoInterpretations.RGB;
 				}
@@ -2907,7 +2907,7 @@ namespace App.Core
 				int extraSamples;
 				switch (PhotoInterp)
 				{
-					case ImGearPhotoInterpretations.SEPARATED:
+					case ImGearPhotoInterpretations.CMYK:
 						extraSamples = SamplesPerPixel - 4;
 						break;
 					case ImGearPhotoInterpretations.RGB:
@@ -2915,8 +2915,8 @@ namespace App.Core
 					case ImGearPhotoInterpretations.CIELAB:
 						extraSamples = SamplesPerPixel - 3;
 						break;
-					case ImGearPhotoInterpretations.WHITE_IS_ZERO:
-					case ImGearPhotoInterpretations.BLACK_IS_ZERO:
+					case ImGearPhotoInterpretations.WHITEZERO:
+					case ImGearPhotoInterpretations.BLACKZERO:
 					case ImGearPhotoInterpretations.PALETTE:
 						extraSamples = SamplesPerPixel - 1;
 						break;
@@ -2926,7 +2926,7 @@ namespace App.Core
 				}
 				if (extraSamples < 0)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_FILE_FORMAT, "Incorrect Samples Per Pixel for this PhotoInterpretation.", SamplesPerPixel, (int)PhotoInterp);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Incorrect Samples Per Pixel for this PhotoInterpretation.", SamplesPerPixel, (int)PhotoInterp);
 				}
 
 				if (extraSamples > 0)
@@ -2947,14 +2947,14 @@ namespace App.Core
 				}
 
 				// Photoshop-specific image resources for alpha images
-				ImGearMetadataNode resourcesNode = LookUpNode(ImGearTIFTagIDs.PHOTOSHOP_IRB);
+				ImGearMetadataNode resourcesNode = LookUpNode(ImGearTIFTagIDs.PHOTOSHOP_RESOURCES);
 				ImGearMetadataTree resources = (resourcesNode is ImGearMetadataTree) ? (ImGearMetadataTree)resourcesNode : null;
 				if (resources != null)
 				{
 					ImGearMetadataTree resource = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.DISPLAY_INFO);
 					if (resource != null)
 					{
-						leaf = resource.Children.a(ImGearPHOTOSHOPTagIDs.BIMBYTEARRAY);
+						leaf = resource.Children.LookUp(ImGearPHOTOSHOPTagIDs.BIMBYTEARRAY);
 						if (leaf != null)
 						{
 							PhotoshopExtraChannelsInfo = (byte[])leaf.Data;
@@ -2964,7 +2964,7 @@ namespace App.Core
 					resource = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.ALPHA_NAMES);
 					if (resource != null)
 					{
-						leaf = resource.Children.a(ImGearPHOTOSHOPTagIDs.BIMBYTEARRAY);
+						leaf = resource.Children.LookUp(ImGearPHOTOSHOPTagIDs.BIMBYTEARRAY);
 						if (leaf != null)
 						{
 							PhotoshopExtraChannelsNames = CreateExtraChannelsNames((byte[])leaf.Data);
@@ -3002,7 +3002,7 @@ namespace App.Core
 
 				if (BitsPerSample[0] <= 8)
 				{
-					if (PhotoInterp == ImGearPhotoInterpretations.WHITE_IS_ZERO || PhotoInterp == ImGearPhotoInterpretations.BLACK_IS_ZERO)
+					if (PhotoInterp == ImGearPhotoInterpretations.WHITEZERO || PhotoInterp == ImGearPhotoInterpretations.BLACKZERO)
 					{
 						Palette = RasterMath.b(BitsPerSample[0]);
 					}
@@ -3011,7 +3011,7 @@ namespace App.Core
 						leaf = LookUpTag(ImGearTIFTagIDs.COLOR_MAP);
 						if (leaf != null)
 						{
-							int paletteSize = RasterMath.n(BitsPerSample[0]);
+							int paletteSize = PaletteHelper.GetEntryCount(BitsPerSample[0]);
 							Palette = new ImGearRGBQuad[paletteSize];
 							if (paletteSize > 0 && leaf.Data is short[])
 							{
@@ -3022,7 +3022,7 @@ namespace App.Core
 								// too much data has been written into the tag
 								if (entries > paletteSize)
 								{
-									ImGearWarning.a(ImGearErrorCodes.ERROR_FILE_FORMAT, "Palette has more entries than expected. Extra entries have been ignored.");
+									ImGearWarning.Warning(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Palette has more entries than expected. Extra entries have been ignored.");
 									entries = paletteSize;
 									mapLength = entries * 3;
 								}
@@ -3108,10 +3108,10 @@ namespace App.Core
 					}
 				}
 
-				Resolution = ReadResolution(base.a());
+				Resolution = ReadResolution(base.Metadata);
 
 				// TIF JPEG datastream offsets
-				leaf = LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT);
+				leaf = LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE);
 				if (leaf != null)
 				{
 					JPEGInterchangeFormat = ToInt(leaf.Data);
@@ -3141,7 +3141,7 @@ namespace App.Core
 					}
 				}
 
-				leaf = LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT_LEN);
+				leaf = LookUpTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_LEN);
 				if (StripOffsets.Length == 1 && leaf != null)
 				{
 					StripBytes = new int[1];
@@ -3149,10 +3149,10 @@ namespace App.Core
 				}
 				else
 				{
-					leaf = LookUpTag(ImGearTIFTagIDs.STRIP_BYTE_COUNTS);
+					leaf = LookUpTag(ImGearTIFTagIDs.STRIP_BYTE_COUNT);
 					if (leaf == null)
 					{
-						leaf = LookUpTag(ImGearTIFTagIDs.TILE_BYTE_COUNTS);
+						leaf = LookUpTag(ImGearTIFTagIDs.TILE_BYTE_COUNT);
 					}
 
 					if (leaf != null)
@@ -3234,7 +3234,7 @@ namespace App.Core
 							name += (char)data[index++];
 						}
 
-						names = (string[])ArrayHelper.a((Array)names, names.Length + 1);
+						names = (string[])ArrayResizer.Resize((Array)names, names.Length + 1);
 
 						names[names.Length - 1] = name;
 					}
@@ -3258,17 +3258,17 @@ namespace App.Core
 						break;
 					}
 
-					int length = BinaryValueHelper.a(data, index, IGByteOrder.MOTOROLA);
+					int length = ByteConverter.ReadInt32(data, index, IGByteOrder.BIG_ENDIAN);
 					index += 4;
 
 					for (int c = 0; c < length && index + 2 <= data.Length; c++)
 					{
-						name += BinaryValueHelper.a(data, index, IGByteOrder.MOTOROLA);
+						name += (char)ByteConverter.ReadInt16(data, index, IGByteOrder.BIG_ENDIAN);
 
 						index += 2;
 					}
 
-					names = (string[])ArrayHelper.a((Array)names, names.Length + 1);
+					names = (string[])ArrayResizer.Resize((Array)names, names.Length + 1);
 
 					names[names.Length - 1] = name;
 				}
@@ -3288,8 +3288,8 @@ namespace App.Core
 
 					JpegFormat.aa jpegOptions = new JpegFormat.aa();
 
-					stream.a(IGByteOrder.MOTOROLA);
-					JPEGMarker marker = (JPEGMarker)(ushort)stream.a();
+					stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
+					JPEGMarker marker = (JPEGMarker)(ushort)stream.ReadInt16();
 					if (marker == JPEGMarker.SOI)
 					{
 						stream.Seek(-2, IGSeekOrigin.CURRENT);
@@ -3316,7 +3316,7 @@ namespace App.Core
 						}
 						else
 						{
-							ImGearException.ThrowError(ImGearErrorCodes.ERROR_FILE_FORMAT, "SOI marker not found.");
+							ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "SOI marker not found.");
 						}
 					}
 
@@ -3337,14 +3337,14 @@ namespace App.Core
 						switch (frame.nativeColorSpace)
 						{
 							case JpegFormat.JPEGNativeColorSpaces.GRAY:
-								PhotoInterp = ImGearPhotoInterpretations.BLACK_IS_ZERO;
+								PhotoInterp = ImGearPhotoInterpretations.BLACKZERO;
 								break;
 							case JpegFormat.JPEGNativeColorSpaces.RGB:
 							case JpegFormat.JPEGNativeColorSpaces.BGR:
 								PhotoInterp = ImGearPhotoInterpretations.RGB;
 								break;
 							case JpegFormat.JPEGNativeColorSpaces.CMYK:
-								PhotoInterp = ImGearPhotoInterpretations.SEPARATED;
+								PhotoInterp = ImGearPhotoInterpretations.CMYK;
 								break;
 							case JpegFormat.JPEGNativeColorSpaces.YCbCr:
 								PhotoInterp = ImGearPhotoInterpretations.YCBCR;
@@ -3363,7 +3363,7 @@ namespace App.Core
 
 				if (Width == 0 || Height == 0)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_INVALID_PAGE_SIZE, "", Width, Height);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_IMAGE_DIMENSIONS, "", Width, Height);
 				}
 			}
 
@@ -3373,19 +3373,18 @@ namespace App.Core
 				switch (igCompression)
 				{
 					case ImGearCompressions.NONE:
-					case ImGearCompressions.UNCOMPRESSED:
 						result = ImGearTIFFCompression.Uncompressed;
 						break;
-					case ImGearCompressions.CCITTFAX1:
+					case ImGearCompressions.HUFFMAN:
 						result = ImGearTIFFCompression.CCITT_1D;
 						break;
-					case ImGearCompressions.CCITTFAX3:
+					case ImGearCompressions.CCITT_G3:
 						result = ImGearTIFFCompression.GROUP_3;
 						break;
-					case ImGearCompressions.CCITTFAX32D:
+					case ImGearCompressions.CCITT_G32D:
 						result = ImGearTIFFCompression.GROUP_3;
 						break;
-					case ImGearCompressions.CCITTFAX4:
+					case ImGearCompressions.CCITT_G4:
 						result = ImGearTIFFCompression.GROUP_4;
 						break;
 					case ImGearCompressions.LZW:
@@ -3401,14 +3400,14 @@ namespace App.Core
 							result = ImGearTIFFCompression.JPEG;
 						}
 						break;
-					case ImGearCompressions.RLEW:
+					case ImGearCompressions.PACKED_BITS:
 						result = ImGearTIFFCompression.Packbits;
 						break;
 					case ImGearCompressions.DEFLATE:
 						result = ImGearTIFFCompression.Deflate;
 						break;
 					default:
-						ImGearException.ThrowError(ImGearErrorCodes.ERROR_BAD_COMPRESSION);
+						ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION);
 						break;
 				}
 
@@ -3514,7 +3513,7 @@ namespace App.Core
 							case ImGearColorSpaceIDs.CMYK:
 								colorSpaceId = 2;
 								break;
-							case ImGearColorSpaceIDs.CIELab:
+							case ImGearColorSpaceIDs.LAB:
 								colorSpaceId = 7;
 								break;
 						}
@@ -3598,33 +3597,33 @@ namespace App.Core
 			{
 				if (dib.Width != 1728 && dib.Width != 2048 && dib.Width != 2482)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_INVALID_PAGE_SIZE, "Invalid image dimention for Class F usage", 0, 0);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_IMAGE_DIMENSIONS, "Invalid image dimention for Class F usage", 0, 0);
 					return;
 				}
-				if (header.PhotoInterp != ImGearPhotoInterpretations.BLACK_IS_ZERO && header.PhotoInterp != ImGearPhotoInterpretations.WHITE_IS_ZERO)
+				if (header.PhotoInterp != ImGearPhotoInterpretations.BLACKZERO && header.PhotoInterp != ImGearPhotoInterpretations.WHITEZERO)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_INVALID_PAGE_SIZE, "Invalid phtometric interpretation for Class F usage", 1, 0);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_IMAGE_DIMENSIONS, "Invalid phtometric interpretation for Class F usage", 1, 0);
 					return;
 				}
 				if (header.Compression != ImGearTIFFCompression.GROUP_3)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_BAD_COMPRESSION, "Invalid compression for Class F usage", 2, 0);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "Invalid compression for Class F usage", 2, 0);
 					return;
 				}
 				if (dib.ChannelDepths[0] != 1)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_INVALID_PAGE_SIZE, "Invalid channel depth for Class F usage", 3, 0);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_IMAGE_DIMENSIONS, "Invalid channel depth for Class F usage", 3, 0);
 					return;
 				}
 				if (header.SamplesPerPixel != 1)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_FILE_FORMAT, "Invalid samples per pixel value for Class F usage", 4, 0);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid samples per pixel value for Class F usage", 4, 0);
 				}
 			}
 
 			public void InitMetadata()
 			{
-				base.a(new ImGearMetadataTree(ImGearMetadataFormats.TIF, (int)ImGearMetadataFormats.TIF));
+				base.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.TIF, (int)ImGearMetadataFormats.TIF);
 			}
 
 			public void DeleteTag(ImGearTIFTagIDs Tag)
@@ -3632,7 +3631,7 @@ namespace App.Core
 				ImGearMetadataLeaf leaf = LookUpTag(Tag);
 				if (leaf != null)
 				{
-					base.a().Children.Remove(leaf);
+					base.Metadata.Children.Remove(leaf);
 				}
 			}
 
@@ -3641,16 +3640,16 @@ namespace App.Core
 				ImGearMetadataLeaf leaf = LookUpTag(tag);
 				if (leaf != null)
 				{
-					base.a().Children.Remove(leaf);
+					base.Metadata.Children.Remove(leaf);
 				}
-				base.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, (int)tag, data, nativeType, true));
+				base.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, (int)tag, data, nativeType, true));
 			}
 
 			void SetTag(ImGearMetadataLeaf leaf)
 			{
 				if (!(leaf.NativeType is ImGearNativeDataTypes))
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_INVALID_PARAMETER, "NativeType is unknown: " + ((object)leaf.NativeType).GetType().ToString() + ".");
+					ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "NativeType is unknown: " + ((object)leaf.NativeType).GetType().ToString() + ".");
 				}
 				SetTag((ImGearTIFTagIDs)((ImGearMetadataNode)leaf).Tag, leaf.Data, (ImGearNativeDataTypes)leaf.NativeType);
 			}
@@ -3658,69 +3657,69 @@ namespace App.Core
 			// moves the header fields into the metadata
 			public void CopyFieldsToMetadata(Codecs.ConversionResult convInfo)
 			{
-				SetTag(ImGearTIFTagIDs.IMAGE_WIDTH, Width, ImGearNativeDataTypes.INT32U);
-				SetTag(ImGearTIFTagIDs.IMAGE_LENGTH, Height, ImGearNativeDataTypes.INT32U);
-				SetTag(ImGearTIFTagIDs.SAMPLE_PER_PIXEL, (short)SamplesPerPixel, ImGearNativeDataTypes.INT16U);
+				SetTag(ImGearTIFTagIDs.IMAGE_WIDTH, Width, ImGearNativeDataTypes.UINT32);
+				SetTag(ImGearTIFTagIDs.IMAGE_HEIGHT, Height, ImGearNativeDataTypes.UINT32);
+				SetTag(ImGearTIFTagIDs.SAMPLES_PER_PIXEL, (short)SamplesPerPixel, ImGearNativeDataTypes.UINT16);
 				short[] depths = new short[BitsPerSample.Length];
 				for (int i = 0; i < BitsPerSample.Length; i++)
 				{
 					depths[i] = (short)BitsPerSample[i];
 				}
-				SetTag(ImGearTIFTagIDs.BITS_PER_SAMPLE, depths, ImGearNativeDataTypes.INT16U);
+				SetTag(ImGearTIFTagIDs.BITS_PER_SAMPLE, depths, ImGearNativeDataTypes.UINT16);
 				if (ExtraSamplesInfo != null)
 				{
-					SetTag(ImGearTIFTagIDs.EXTRA_SAMPLES, ExtraSamplesInfo, ImGearNativeDataTypes.INT16U);
+					SetTag(ImGearTIFTagIDs.EXTRA_SAMPLES, ExtraSamplesInfo, ImGearNativeDataTypes.UINT16);
 				}
-				SetTag(ImGearTIFTagIDs.PHOTOMETRIC_INTERPRETATION, (short)(int)PhotoInterp, ImGearNativeDataTypes.INT16U);
-				SetTag(ImGearTIFTagIDs.FILL_ORDER, (short)(ushort)FillOrder, ImGearNativeDataTypes.INT16U);
+				SetTag(ImGearTIFTagIDs.PHOTO_INTERP, (short)(int)PhotoInterp, ImGearNativeDataTypes.UINT16);
+				SetTag(ImGearTIFTagIDs.FILL_ORDER, (short)(ushort)FillOrder, ImGearNativeDataTypes.UINT16);
 				if (SamplesPerPixel > 1)
 				{
-					SetTag(ImGearTIFTagIDs.PLANAR_CONFIG, (short)(ushort)PlanarConfig, ImGearNativeDataTypes.INT16U);
+					SetTag(ImGearTIFTagIDs.PLANAR_CONFIG, (short)(ushort)PlanarConfig, ImGearNativeDataTypes.UINT16);
 				}
 
-				SetTag(ImGearTIFTagIDs.COMPRESSION, (short)(int)Compression, ImGearNativeDataTypes.INT16U);
+				SetTag(ImGearTIFTagIDs.COMPRESSION, (short)(int)Compression, ImGearNativeDataTypes.UINT16);
 				if (!Tiled)
 				{
-					SetTag(ImGearTIFTagIDs.STRIP_OFFSETS, StripOffsets, ImGearNativeDataTypes.INT32U);
-					SetTag(ImGearTIFTagIDs.STRIP_BYTE_COUNTS, StripBytes, ImGearNativeDataTypes.INT32U);
+					SetTag(ImGearTIFTagIDs.STRIP_OFFSETS, StripOffsets, ImGearNativeDataTypes.UINT32);
+					SetTag(ImGearTIFTagIDs.STRIP_BYTE_COUNT, StripBytes, ImGearNativeDataTypes.UINT32);
 					if (RowsPerStrip <= 65535)
 					{
-						SetTag(ImGearTIFTagIDs.ROWS_PER_STRIP, (short)RowsPerStrip, ImGearNativeDataTypes.INT16U);
+						SetTag(ImGearTIFTagIDs.ROWS_PER_STRIP, (short)RowsPerStrip, ImGearNativeDataTypes.UINT16);
 					}
 					else
 					{
-						SetTag(ImGearTIFTagIDs.ROWS_PER_STRIP, RowsPerStrip, ImGearNativeDataTypes.INT32U);
+						SetTag(ImGearTIFTagIDs.ROWS_PER_STRIP, RowsPerStrip, ImGearNativeDataTypes.UINT32);
 					}
 				}
 				else
 				{
-					SetTag(ImGearTIFTagIDs.TILE_OFFSETS, StripOffsets, ImGearNativeDataTypes.INT32U);
-					SetTag(ImGearTIFTagIDs.TILE_BYTE_COUNTS, StripBytes, ImGearNativeDataTypes.INT32U);
+					SetTag(ImGearTIFTagIDs.TILE_OFFSETS, StripOffsets, ImGearNativeDataTypes.UINT32);
+					SetTag(ImGearTIFTagIDs.TILE_BYTE_COUNT, StripBytes, ImGearNativeDataTypes.UINT32);
 					if (TileWidth <= 65535)
 					{
-						SetTag(ImGearTIFTagIDs.TILE_WIDTH, (short)TileWidth, ImGearNativeDataTypes.INT16U);
+						SetTag(ImGearTIFTagIDs.TILE_WIDTH, (short)TileWidth, ImGearNativeDataTypes.UINT16);
 					}
 					else
 					{
-						SetTag(ImGearTIFTagIDs.TILE_WIDTH, TileWidth, ImGearNativeDataTypes.INT32U);
+						SetTag(ImGearTIFTagIDs.TILE_WIDTH, TileWidth, ImGearNativeDataTypes.UINT32);
 					}
 					if (TileHeight <= 65535)
 					{
-						SetTag(ImGearTIFTagIDs.TILE_LENGTH, (short)TileHeight, ImGearNativeDataTypes.INT16U);
+						SetTag(ImGearTIFTagIDs.TILE_HEIGHT, (short)TileHeight, ImGearNativeDataTypes.UINT16);
 					}
 					else
 					{
-						SetTag(ImGearTIFTagIDs.TILE_LENGTH, TileHeight, ImGearNativeDataTypes.INT32U);
+						SetTag(ImGearTIFTagIDs.TILE_HEIGHT, TileHeight, ImGearNativeDataTypes.UINT32);
 					}
 				}
-				SetTag(ImGearTIFTagIDs.ORIENTATION, (short)(int)Orientation, ImGearNativeDataTypes.INT16U);
+				SetTag(ImGearTIFTagIDs.ORIENTATION, (short)(int)Orientation, ImGearNativeDataTypes.UINT16);
 
 				ImGearTIFFResolutionUnit resolutionUnit = ToTiffResolutionUnit(Resolution.Units);
 				ImGearRationalInt xResolution = new ImGearRationalInt(Resolution.XNumerator, Resolution.XDenominator);
 				ImGearRationalInt yResolution = new ImGearRationalInt(Resolution.YNumerator, Resolution.YDenominator);
-				SetTag(ImGearTIFTagIDs.RESOLUTION_UNIT, (short)(int)resolutionUnit, ImGearNativeDataTypes.INT16U);
-				SetTag(ImGearTIFTagIDs.X_RESOLUTION, xResolution, ImGearNativeDataTypes.RATIONAL);
-				SetTag(ImGearTIFTagIDs.Y_RESOLUTION, yResolution, ImGearNativeDataTypes.RATIONAL);
+				SetTag(ImGearTIFTagIDs.RES_UNIT, (short)(int)resolutionUnit, ImGearNativeDataTypes.UINT16);
+				SetTag(ImGearTIFTagIDs.X_RES, xResolution, ImGearNativeDataTypes.RATIONAL_UINT32);
+				SetTag(ImGearTIFTagIDs.Y_RES, yResolution, ImGearNativeDataTypes.RATIONAL_UINT32);
 
 				// Remove unsupported tags
 				if (Compression != ImGearTIFFCompression.LZW)
@@ -3728,7 +3727,7 @@ namespace App.Core
 					ImGearMetadataLeaf predictor = LookUpTag(ImGearTIFTagIDs.PREDICTOR);
 					if (predictor != null)
 					{
-						base.a().Children.Remove(predictor);
+						base.Metadata.Children.Remove(predictor);
 					}
 				}
 
@@ -3745,40 +3744,40 @@ namespace App.Core
 						t4Options += 4;
 					}
 
-					SetTag(ImGearTIFTagIDs.T4_OPTIONS, t4Options, ImGearNativeDataTypes.INT32U);
+					SetTag(ImGearTIFTagIDs.T4_OPTIONS, t4Options, ImGearNativeDataTypes.UINT32);
 				}
 				else if (Compression == ImGearTIFFCompression.JPEG)
 				{
 					int[] tableOffsets = new int[SamplesPerPixel];
-					ArrayHelper.d(tableOffsets, 0);
+					ArrayResizer.d(tableOffsets, 0);
 					short[] samplingFactors = new short[] { 2, 1 };
-					ArrayHelper.a(samplingFactors, (short)0);
+					ArrayResizer.a(samplingFactors, 0, samplingFactors.Length, (short)0);
 
 					SetTag(ImGearTIFTagIDs.JPEG_PROC, 1, ImGearNativeDataTypes.INT16);
-					SetTag(ImGearTIFTagIDs.JPEG_QTABLES, tableOffsets, ImGearNativeDataTypes.INT32U);
-					SetTag(ImGearTIFTagIDs.JPEG_DCTABLES, tableOffsets, ImGearNativeDataTypes.INT32U);
-					SetTag(ImGearTIFTagIDs.JPEG_ACTABLES, tableOffsets, ImGearNativeDataTypes.INT32U);
-					SetTag(ImGearTIFTagIDs.JPEG_SAMPLING_FACTORS, samplingFactors, ImGearNativeDataTypes.INT16);
-					SetTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT, 0, ImGearNativeDataTypes.INT32U);
-					SetTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT_LEN, 0, ImGearNativeDataTypes.INT32U);
+					SetTag(ImGearTIFTagIDs.JPEG_Q_TABLES, tableOffsets, ImGearNativeDataTypes.UINT32);
+					SetTag(ImGearTIFTagIDs.JPEG_DC_TABLES, tableOffsets, ImGearNativeDataTypes.UINT32);
+					SetTag(ImGearTIFTagIDs.JPEG_AC_TABLES, tableOffsets, ImGearNativeDataTypes.UINT32);
+					SetTag(ImGearTIFTagIDs.YCBCR_SUBSAMPLING, samplingFactors, ImGearNativeDataTypes.INT16);
+					SetTag(ImGearTIFTagIDs.JPEG_INTERCHANGE, 0, ImGearNativeDataTypes.UINT32);
+					SetTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_LEN, 0, ImGearNativeDataTypes.UINT32);
 				}
 				else if (Compression == ImGearTIFFCompression.JPEG_2)
 				{
 					DeleteTag(ImGearTIFTagIDs.JPEG_PROC);
-					DeleteTag(ImGearTIFTagIDs.JPEG_QTABLES);
-					DeleteTag(ImGearTIFTagIDs.JPEG_DCTABLES);
-					DeleteTag(ImGearTIFTagIDs.JPEG_ACTABLES);
-					DeleteTag(ImGearTIFTagIDs.JPEG_SAMPLING_FACTORS);
-					DeleteTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT);
-					DeleteTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT_LEN);
+					DeleteTag(ImGearTIFTagIDs.JPEG_Q_TABLES);
+					DeleteTag(ImGearTIFTagIDs.JPEG_DC_TABLES);
+					DeleteTag(ImGearTIFTagIDs.JPEG_AC_TABLES);
+					DeleteTag(ImGearTIFTagIDs.YCBCR_SUBSAMPLING);
+					DeleteTag(ImGearTIFTagIDs.JPEG_INTERCHANGE);
+					DeleteTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_LEN);
 				}
 				else if (Compression == ImGearTIFFCompression.LZW)
 				{
-					SetTag(ImGearTIFTagIDs.PREDICTOR, (ushort)(int)Predictor, ImGearNativeDataTypes.INT16U);
+					SetTag(ImGearTIFTagIDs.PREDICTOR, (ushort)(int)Predictor, ImGearNativeDataTypes.UINT16);
 				}
 
 				DeleteTag(ImGearTIFTagIDs.WHITE_POINT);
-				DeleteTag(ImGearTIFTagIDs.PRIMARY_CHROMATICITIES);
+				DeleteTag(ImGearTIFTagIDs.PRIMARY_CHROMA);
 			}
 
 			public void AddAuxiliaryMetadata(ImGearRasterPage page, int pageNum, int newPageCount, TiffOptions options)
@@ -3789,7 +3788,7 @@ namespace App.Core
 					subfileType |= 2; // page of a multi-page file
 				}
 
-				SetTag(ImGearTIFTagIDs.NEW_SUBFILE_TYPE, (int)subfileType, ImGearNativeDataTypes.INT32U);
+				SetTag(ImGearTIFTagIDs.NEW_SUBFILE_TYPE, (int)subfileType, ImGearNativeDataTypes.UINT32);
 
 				short[] pageNumber;
 				if (options.IncludePageNumber)
@@ -3797,20 +3796,20 @@ namespace App.Core
 					pageNumber = new short[2];
 					pageNumber[0] = (short)pageNum;
 					pageNumber[1] = (short)newPageCount;
-					SetTag(ImGearTIFTagIDs.PAGE_NUMBER, pageNumber, ImGearNativeDataTypes.INT16U);
+					SetTag(ImGearTIFTagIDs.PAGE_NUMBER, pageNumber, ImGearNativeDataTypes.UINT16);
 				}
 
 				string software = "ImageGear";
-				SetTag(ImGearTIFTagIDs.SOFTWARE, software, ImGearNativeDataTypes.ASCII);
+				SetTag(ImGearTIFTagIDs.SOFTWARE, software, ImGearNativeDataTypes.STRING);
 
 				string dateTime = DateTime.Now.ToString();
-				SetTag(ImGearTIFTagIDs.DATE_TIME, dateTime, ImGearNativeDataTypes.ASCII);
+				SetTag(ImGearTIFTagIDs.DATE_TIME, dateTime, ImGearNativeDataTypes.STRING);
 
 				string artist;
 				if (!options.SaveClassF)
 				{
 					artist = io;
-					SetTag(ImGearTIFTagIDs.ARTIST, artist, ImGearNativeDataTypes.ASCII);
+					SetTag(ImGearTIFTagIDs.ARTIST, artist, ImGearNativeDataTypes.STRING);
 				}
 			}
 
@@ -3825,7 +3824,7 @@ namespace App.Core
 
 				ImGearMetadataTree resources = null;
 
-				ImGearMetadataTree source = userMetadata.Children.LookUp(ImGearTIFTagIDs.PHOTOSHOP_IRB) as ImGearMetadataTree;
+				ImGearMetadataTree source = userMetadata.Children.LookUp(ImGearTIFTagIDs.PHOTOSHOP_RESOURCES) as ImGearMetadataTree;
 				if (source == null)
 				{
 					ImGearMetadataTree app13 = userMetadata.Children.LookUp(ImGearJPEGTagIDs.APP13) as ImGearMetadataTree;
@@ -3852,8 +3851,8 @@ namespace App.Core
 				}
 
 				displayInfo = new ImGearMetadataTree(ImGearMetadataFormats.PS_IRB, 1007, "DisplayInfo");
-				displayInfo.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PS_IRB, 1007, PhotoshopExtraChannelsInfo.Length, ImGearNativeDataTypes.INT16U, false, "PhotoshopImageResourceSize"));
-				displayInfo.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PS_IRB, 4, PhotoshopExtraChannelsInfo, ImGearNativeDataTypes.IGARRAY, false));
+				displayInfo.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PS_IRB, 1007, PhotoshopExtraChannelsInfo.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
+				displayInfo.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PS_IRB, 4, PhotoshopExtraChannelsInfo, ImGearNativeDataTypes.RAW_DATA, false));
 				resources.Children.Add(displayInfo);
 
 				ImGearMetadataTree alphaNames = (ImGearMetadataTree)resources.Children.LookUp(1006);
@@ -3865,18 +3864,18 @@ namespace App.Core
 
 				alphaNames = new ImGearMetadataTree(ImGearMetadataFormats.PS_IRB, 1006, "AlphaNames");
 				byte[] names = CreatePhotoshopExtraChannelsNamesTag(PhotoshopExtraChannelsNames);
-				alphaNames.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PS_IRB, 1006, names.Length, ImGearNativeDataTypes.INT16U, false, "PhotoshopImageResourceSize"));
-				alphaNames.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PS_IRB, 4, names, ImGearNativeDataTypes.IGARRAY, false));
+				alphaNames.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PS_IRB, 1006, names.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
+				alphaNames.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PS_IRB, 4, names, ImGearNativeDataTypes.RAW_DATA, false));
 				resources.Children.Add(alphaNames);
 
 				ImGearMetadataTree iptc;
 				if (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.TIF)
 				{
-					iptc = userMetadata.Children.a(ImGearTIFTagIDs.IPTC);
+					iptc = (userMetadata.Children.LookUp(ImGearTIFTagIDs.IPTC_NAA) as ImGearMetadataTree);
 				}
 				else if (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.EXIF)
 				{
-					iptc = userMetadata.Children.a(new Enum[] { (ImGearTIFTagIDs)(int)ImGearMetadataFormats.TIF, ImGearTIFTagIDs.IPTC });
+					iptc = (userMetadata.Children.LookUp(new Enum[] { (ImGearTIFTagIDs)(int)ImGearMetadataFormats.TIF, ImGearTIFTagIDs.IPTC_NAA }) as ImGearMetadataTree);
 				}
 				else
 				{
@@ -3922,7 +3921,7 @@ namespace App.Core
 
 				if (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.TIF || ((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.EXIF)
 				{
-					ImGearMetadataTree ifd = (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.TIF) ? userMetadata : ((((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.EXIF) ? userMetadata.Children.a(ImGearMetadataFormats.TIF) : null);
+					ImGearMetadataTree ifd = (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.TIF) ? userMetadata : ((((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.EXIF) ? (userMetadata.Children.LookUp(ImGearMetadataFormats.TIF) as ImGearMetadataTree) : null);
 					if (ifd != null)
 					{
 						for (int i = 0; i < ifd.Children.Count; i++)
@@ -3965,12 +3964,12 @@ namespace App.Core
 						}
 					}
 				}
-				else if (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.JPEG)
+				else if (((ImGearMetadataNode)userMetadata).Format == ImGearMetadataFormats.JPG)
 				{
 					// Only copy EXIF from JPEG, because the writer adds its own metadata
 					if (options.SaveExistingExif)
 					{
-						ImGearMetadataTree exif = userMetadata.Children.a(new Enum[] { ImGearJPEGTagIDs.APP1, (ImGearTIFTagIDs)(int)ImGearMetadataFormats.TIF });
+						ImGearMetadataTree exif = (userMetadata.Children.LookUp(new Enum[] { ImGearJPEGTagIDs.APP1, (ImGearTIFTagIDs)(int)ImGearMetadataFormats.TIF }) as ImGearMetadataTree);
 
 						if (exif != null)
 						{
@@ -3989,7 +3988,7 @@ namespace App.Core
 						}
 					}
 
-					ImGearMetadataTree iptc = userMetadata.Children.a(new Enum[] { ImGearJPEGTagIDs.APP13, ImGearJPEGTagIDs.PHOTOSHOP, ImGearPHOTOSHOPTagIDs.IPTC_NAA, ImGearPHOTOSHOPTagIDs.IPTC_NAA });
+					ImGearMetadataTree iptc = userMetadata.Children.LookUp(new Enum[] { ImGearJPEGTagIDs.APP13, ImGearJPEGTagIDs.PHOTOSHOP, ImGearPHOTOSHOPTagIDs.IPTC_NAA, ImGearPHOTOSHOPTagIDs.IPTC_NAA });
 					if (iptc != null)
 					{
 						byte[] iptcData = MetadataSerializer.SaveMetadata(iptc);
@@ -4005,17 +4004,17 @@ namespace App.Core
 				// Exif datasets
 				if (options.SaveExif || (options.SaveExistingExif && ExifMetadataHandler.HasExifTags(userMetadataHead)))
 				{
-					SetTag(ImGearTIFTagIDs.EXIF_IFD, 0, ImGearNativeDataTypes.INT32);
+					SetTag(ImGearTIFTagIDs.EXIF_IFDPOINTER, 0, ImGearNativeDataTypes.INT32);
 
 					if (options.SaveExistingExif)
 					{
 						ImGearMetadataTree exifTree = ExifMetadataHandler.GetExifTree(userMetadataHead);
 						if (exifTree != null)
 						{
-							ImGearMetadataTree gps = exifTree.Children.a(ImGearMetadataFormats.GPS);
+							ImGearMetadataTree gps = (exifTree.Children.LookUp(ImGearMetadataFormats.ImGearEXIF_GPS) as ImGearMetadataTree);
 							if (gps != null)
 							{
-								SetTag(ImGearTIFTagIDs.GPS_IFD, 0, ImGearNativeDataTypes.INT32);
+								SetTag(ImGearTIFTagIDs.GPSINFOIFDPOINTER, 0, ImGearNativeDataTypes.INT32);
 							}
 						}
 					}
@@ -4032,44 +4031,44 @@ namespace App.Core
 				bool valid = false;
 				switch ((ImGearNativeDataTypes)leaf.NativeType)
 				{
-					case ImGearNativeDataTypes.NONE:
+					case ImGearNativeDataTypes.UNKNOWN:
 					case ImGearNativeDataTypes.INT8:
-					case ImGearNativeDataTypes.INT8U:
-					case ImGearNativeDataTypes.IGARRAY:
+					case ImGearNativeDataTypes.UINT8:
+					case ImGearNativeDataTypes.RAW_DATA:
 						if (leaf.Data is byte || leaf.Data is sbyte || leaf.Data is byte[] || leaf.Data is sbyte[])
 						{
 							valid = true;
 						}
 						break;
 					case ImGearNativeDataTypes.INT16:
-					case ImGearNativeDataTypes.INT16U:
+					case ImGearNativeDataTypes.UINT16:
 						if (leaf.Data is short || leaf.Data is ushort || leaf.Data is short[] || leaf.Data is ushort[])
 						{
 							valid = true;
 						}
 						break;
 					case ImGearNativeDataTypes.INT32:
-					case ImGearNativeDataTypes.INT32U:
+					case ImGearNativeDataTypes.UINT32:
 						if (leaf.Data is int || leaf.Data is uint || leaf.Data is int[] || leaf.Data is uint[])
 						{
 							valid = true;
 						}
 						break;
 					case ImGearNativeDataTypes.INT64:
-					case ImGearNativeDataTypes.INT64U:
+					case ImGearNativeDataTypes.UINT64:
 						if (leaf.Data is long || leaf.Data is ulong || leaf.Data is long[] || leaf.Data is ulong[])
 						{
 							valid = true;
 						}
 						break;
-					case ImGearNativeDataTypes.SRATIONAL:
-					case ImGearNativeDataTypes.RATIONAL:
+					case ImGearNativeDataTypes.RATIONAL_INT32:
+					case ImGearNativeDataTypes.RATIONAL_UINT32:
 						if (leaf.Data is ImGearRationalInt || leaf.Data is ImGearRationalInt[])
 						{
 							valid = true;
 						}
 						break;
-					case ImGearNativeDataTypes.ASCII:
+					case ImGearNativeDataTypes.STRING:
 						if (leaf.Data is string)
 						{
 							valid = true;
@@ -4115,12 +4114,12 @@ namespace App.Core
 				if (!Tiled)
 				{
 					DeleteTag(ImGearTIFTagIDs.TILE_OFFSETS);
-					DeleteTag(ImGearTIFTagIDs.TILE_BYTE_COUNTS);
+					DeleteTag(ImGearTIFTagIDs.TILE_BYTE_COUNT);
 				}
 				else
 				{
 					DeleteTag(ImGearTIFTagIDs.STRIP_OFFSETS);
-					DeleteTag(ImGearTIFTagIDs.STRIP_BYTE_COUNTS);
+					DeleteTag(ImGearTIFTagIDs.STRIP_BYTE_COUNT);
 					DeleteTag(ImGearTIFTagIDs.ROWS_PER_STRIP);
 				}
 
@@ -4133,11 +4132,11 @@ namespace App.Core
 
 				if (!Tiled)
 				{
-					tag = ImGearTIFTagIDs.STRIP_BYTE_COUNTS;
+					tag = ImGearTIFTagIDs.STRIP_BYTE_COUNT;
 				}
 				else
 				{
-					tag = ImGearTIFTagIDs.TILE_BYTE_COUNTS;
+					tag = ImGearTIFTagIDs.TILE_BYTE_COUNT;
 				}
 
 				leaf = LookUpTag(tag);
@@ -4156,30 +4155,30 @@ namespace App.Core
 				{
 					for (int i = offsets.Length; i < count; i++)
 					{
-						result = (uint[])ArrayHelper.a((Array)result, offsets.Length + 1);
+						result = (uint[])ArrayResizer.Resize((Array)result, offsets.Length + 1);
 						result[result.Length - 1] = result[result.Length - 2];
 					}
 				}
 				else
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.ERROR_INVALID_PARAMETER, "JPEG table offsets tag value not definrd.");
+					ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "JPEG table offsets tag value not definrd.");
 				}
 				return result;
 			}
 
 			public void UpdateJPEGTags(JpegFormat.y JpegHeader, long interchange, long interchangeLength)
 			{
-				SetTag(ImGearTIFTagIDs.JPEG_QTABLES, ExtendOffsets(JpegHeader.DQT.QTableOffsets, SamplesPerPixel), ImGearNativeDataTypes.INT32U);
-				SetTag(ImGearTIFTagIDs.JPEG_DCTABLES, ExtendOffsets(JpegHeader.DHT.DCTableOffsets, SamplesPerPixel), ImGearNativeDataTypes.INT32U);
-				SetTag(ImGearTIFTagIDs.JPEG_ACTABLES, ExtendOffsets(JpegHeader.DHT.ACTableOffsets, SamplesPerPixel), ImGearNativeDataTypes.INT32U);
+				SetTag(ImGearTIFTagIDs.JPEG_Q_TABLES, ExtendOffsets(JpegHeader.DQT.QTableOffsets, SamplesPerPixel), ImGearNativeDataTypes.UINT32);
+				SetTag(ImGearTIFTagIDs.JPEG_DC_TABLES, ExtendOffsets(JpegHeader.DHT.DCTableOffsets, SamplesPerPixel), ImGearNativeDataTypes.UINT32);
+				SetTag(ImGearTIFTagIDs.JPEG_AC_TABLES, ExtendOffsets(JpegHeader.DHT.ACTableOffsets, SamplesPerPixel), ImGearNativeDataTypes.UINT32);
 
 				short[] samplingFactors = new short[2];
 				samplingFactors[0] = (short)JpegHeader.SOF.MaxHSampling;
 				samplingFactors[1] = (short)JpegHeader.SOF.MaxVSampling;
-				SetTag(ImGearTIFTagIDs.JPEG_SAMPLING_FACTORS, samplingFactors, ImGearNativeDataTypes.INT16);
+				SetTag(ImGearTIFTagIDs.YCBCR_SUBSAMPLING, samplingFactors, ImGearNativeDataTypes.INT16);
 
-				SetTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT, (int)interchange, ImGearNativeDataTypes.INT32U);
-				SetTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT_LEN, (int)interchangeLength, ImGearNativeDataTypes.INT32U);
+				SetTag(ImGearTIFTagIDs.JPEG_INTERCHANGE, (int)interchange, ImGearNativeDataTypes.UINT32);
+				SetTag(ImGearTIFTagIDs.JPEG_INTERCHANGE_LEN, (int)interchangeLength, ImGearNativeDataTypes.UINT32);
 			}
 
 			public override ImGearCompressions CommonCompression
@@ -4187,29 +4186,29 @@ namespace App.Core
 				// maps from TIFF compression to ImageGear compression
 				get
 				{
-					ImGearCompressions result = ImGearCompressions.UNCOMPRESSED;
+					ImGearCompressions result = ImGearCompressions.NONE;
 					switch (Compression)
 					{
 						case ImGearTIFFCompression.Uncompressed:
-							result = ImGearCompressions.UNCOMPRESSED;
+							result = ImGearCompressions.NONE;
 							break;
 						case ImGearTIFFCompression.CCITT_1D:
-							result = ImGearCompressions.CCITTFAX1;
+							result = ImGearCompressions.HUFFMAN;
 							break;
 						case ImGearTIFFCompression.GROUP_3:
 							switch (Group34Type)
 							{
 								case TiffGroup34Types.G32D:
 								case TiffGroup34Types.G32DP:
-									result = ImGearCompressions.CCITTFAX32D;
+									result = ImGearCompressions.CCITT_G32D;
 									break;
 								default:
-									result = ImGearCompressions.CCITTFAX3;
+									result = ImGearCompressions.CCITT_G3;
 									break;
 							}
 							break;
 						case ImGearTIFFCompression.GROUP_4:
-							result = ImGearCompressions.CCITTFAX4;
+							result = ImGearCompressions.CCITT_G4;
 							break;
 						case ImGearTIFFCompression.LZW:
 							result = ImGearCompressions.LZW;
@@ -4219,10 +4218,10 @@ namespace App.Core
 							result = ImGearCompressions.JPEG;
 							break;
 						case ImGearTIFFCompression.Packbits:
-							result = ImGearCompressions.RLEW;
+							result = ImGearCompressions.PACKED_BITS;
 							break;
 						case ImGearTIFFCompression.Thunderscan:
-							result = ImGearCompressions.RLEW;
+							result = ImGearCompressions.PACKED_BITS;
 							break;
 						case ImGearTIFFCompression.ABIC_BW:
 							result = ImGearCompressions.ABIC_BW;
@@ -4231,10 +4230,10 @@ namespace App.Core
 							result = ImGearCompressions.ABIC_GRAY;
 							break;
 						case ImGearTIFFCompression.ABIC_IOCA:
-							result = ImGearCompressions.ABIC_IOCA;
+							result = ImGearCompressions.ABIC;
 							break;
 						case ImGearTIFFCompression.JBIG:
-							result = ImGearCompressions.JBIG_BW;
+							result = ImGearCompressions.JBIG;
 							break;
 						case ImGearTIFFCompression.Deflate:
 						case ImGearTIFFCompression.DeflateObsolete:
@@ -4251,7 +4250,7 @@ namespace App.Core
 			public TiffHeader()
 				: base()
 			{
-				this.Orientation = ImGearOrientationModes.FIRST_COL_FIRST_ROW;
+				this.Orientation = ImGearOrientationModes.TOP_LEFT;
 			}
 
 			static TiffHeader()
@@ -4350,7 +4349,7 @@ namespace App.Core
 							if (stream.CheckLength((long)((uint)(tempEntry.Value + ir + tempEntry.ValueSize))))
 							{
 								stream.Seek(tempEntry.Value + ir + SubIFDNumber * 4, IGSeekOrigin.BEGIN);
-								subIfdOffset = (uint)stream.b9();
+								subIfdOffset = (uint)stream.ReadInt32();
 							}
 						}
 						else
@@ -4362,7 +4361,7 @@ namespace App.Core
 					}
 					else
 					{
-						ImGearException.ThrowError(ImGearErrorCodes.ERROR_INVALID_PARAMETER, "Control parameter 'SupIFDpath' is invalid.");
+						ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Control parameter 'SupIFDpath' is invalid.");
 					}
 				}
 			}
@@ -4392,7 +4391,7 @@ namespace App.Core
 			//reads an IFD
 			public void Read(EndianStream stream)
 			{
-				ip = (ushort)stream.a(); //size in entries
+				ip = (ushort)stream.ReadInt16(); //size in entries
 				if (ip > c_MaxTagCount) // Obvious stream damage
 				{
 					ip = 0;
@@ -4400,10 +4399,10 @@ namespace App.Core
 				Entries = new TiffIFDEntry[(int)ip];
 				for (int i = 0; i < ip; i++)
 				{
-					Entries[i].Tag = (ushort)stream.a();
-					Entries[i].Type = stream.a();
-					Entries[i].Count = stream.b9();
-					Entries[i].Value = stream.b9();
+					Entries[i].Tag = (ushort)stream.ReadInt16();
+					Entries[i].Type = stream.ReadInt16();
+					Entries[i].Count = stream.ReadInt32();
+					Entries[i].Value = stream.ReadInt32();
 					// IPTC data is read as a block of bytes
 					if (Entries[i].Tag == 33723)
 					{
@@ -4418,7 +4417,7 @@ namespace App.Core
 				//check for overflow
 				if (stream.CheckLength(stream.Position + 4))
 				{
-					iq = (uint)stream.b9();
+					iq = (uint)stream.ReadInt32();
 				}
 				else
 				{
@@ -4430,14 +4429,14 @@ namespace App.Core
 			//skips an IFD, useful for loading tiff images with large amounts of IFDs
 			public static int SkipIFD(EndianStream stream)
 			{
-				int numEntries = stream.a();
+				int numEntries = stream.ReadInt16();
 				if (numEntries > c_MaxTagCount) // Obvious stream damage
 				{
 					numEntries = 0;
 				}
 				int bytesOfEntries = numEntries * 12;
 				stream.Seek(bytesOfEntries, IGSeekOrigin.CURRENT);
-				int nextIFD = stream.b9();
+				int nextIFD = stream.ReadInt32();
 				return nextIFD;
 			}
 
@@ -4448,7 +4447,7 @@ namespace App.Core
 			public static int OverwriteTag(EndianStream stream, ImGearTIFTagIDs tag, TiffDataTypes type, int count, object data)
 			{
 				TiffIFDEntry tempEntry = default(TiffIFDEntry);
-				int numEntries = stream.a();
+				int numEntries = stream.ReadInt16();
 				if (numEntries > c_MaxTagCount) // Obvious stream damage
 				{
 					numEntries = 0;
@@ -4458,13 +4457,13 @@ namespace App.Core
 				int i = 0;
 				for (; i < numEntries && !found; i++)
 				{
-					tempEntry.Tag = (ushort)stream.a();
-					tempEntry.Type = stream.a();
-					tempEntry.Count = stream.b9();
+					tempEntry.Tag = (ushort)stream.ReadInt16();
+					tempEntry.Type = stream.ReadInt16();
+					tempEntry.Count = stream.ReadInt32();
 					if (tempEntry.Tag == (ushort)(int)tag && tempEntry.Type == (short)(ushort)type && tempEntry.Count == count)
 					{
-						int value = EncodeInlineValue(type, count, stream.a(), data);
-						stream.be(value);
+						int value = EncodeInlineValue(type, count, stream.ByteOrder, data);
+						stream.WriteInt32(value);
 						found = true;
 					}
 					else
@@ -4476,7 +4475,7 @@ namespace App.Core
 				// put the stream on the next IFD offset
 				int bytesToSkip = (numEntries - i) * 12;
 				stream.Seek(bytesToSkip, IGSeekOrigin.CURRENT);
-				int nextIFD = stream.b9();
+				int nextIFD = stream.ReadInt32();
 				return nextIFD;
 			}
 
@@ -4505,7 +4504,7 @@ namespace App.Core
 
 					validSize = requestedSize - missingBytes;
 
-					ImGearWarning.a(ImGearErrorCodes.ERROR_FILE_FORMAT, "At least one tif tag value corrupted.");
+					ImGearWarning.Warning(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "At least one tif tag value corrupted.");
 				}
 
 				stream.Seek(position, IGSeekOrigin.BEGIN);
@@ -4517,7 +4516,7 @@ namespace App.Core
 			{
 				ImGearMetadataFormats format = it;
 
-				if (format == ImGearMetadataFormats.MAKERNOTE)
+				if (format == ImGearMetadataFormats.ImGearEXIF_MAKERNOTE)
 				{
 					format = MakerNoteParser.IfdFormatTable.GetIfdFormat(format, tag);
 				}
@@ -4609,8 +4608,8 @@ namespace App.Core
 					if (stream.CheckLength((long)((uint)(Entries[index].Value + ir + tagSize))))
 					{
 						stream.Seek(Entries[index].Value + ir, IGSeekOrigin.BEGIN);
-						tempArray = stream.c(tagSize);
-						result = DecodeValueBytes((TiffDataTypes)(ushort)Entries[index].Type, Entries[index].Count, stream.a(), tempArray);
+						tempArray = stream.ReadBytes(tagSize);
+						result = DecodeValueBytes((TiffDataTypes)(ushort)Entries[index].Type, Entries[index].Count, stream.ByteOrder, tempArray);
 					}
 					else if (!stream.CheckLength((long)((uint)(Entries[index].Value + ir + 1))))
 					{
@@ -4623,20 +4622,20 @@ namespace App.Core
 						int validSize = GetReadableSize(stream, Entries[index], ref tagSize);
 						stream.Seek(Entries[index].Value + ir, IGSeekOrigin.BEGIN);
 
-						tempArray = stream.c(tagSize);
+						tempArray = stream.ReadBytes(tagSize);
 						if (existingTagSize - tagSize > 0)
 						{
 							// pad the missing values with zeros
-							tempArray = (byte[])ArrayHelper.a((Array)tempArray, existingTagSize);
-							ArrayHelper.a(tempArray, validSize, existingTagSize - validSize, (byte)0);
+							tempArray = (byte[])ArrayResizer.Resize((Array)tempArray, existingTagSize);
+							ArrayResizer.a(tempArray, validSize, existingTagSize - validSize, (byte)0);
 						}
 
-						result = DecodeValueBytes((TiffDataTypes)(ushort)Entries[index].Type, Entries[index].Count, stream.a(), tempArray);
+						result = DecodeValueBytes((TiffDataTypes)(ushort)Entries[index].Type, Entries[index].Count, stream.ByteOrder, tempArray);
 					}
 				}
 				else
 				{
-					result = DecodeInlineValue((TiffDataTypes)(ushort)Entries[index].Type, Entries[index].Count, stream.a(), Entries[index].Value);
+					result = DecodeInlineValue((TiffDataTypes)(ushort)Entries[index].Type, Entries[index].Count, stream.ByteOrder, Entries[index].Value);
 				}
 
 				return result;
@@ -4767,7 +4766,7 @@ namespace App.Core
 					if (metaNode is ImGearMetadataLeaf)
 					{
 						ImGearMetadataLeaf metaLeaf = (ImGearMetadataLeaf)metaNode;
-						if ((ImGearNativeDataTypes)metaLeaf.NativeType != ImGearNativeDataTypes.NONE)
+						if ((ImGearNativeDataTypes)metaLeaf.NativeType != ImGearNativeDataTypes.UNKNOWN)
 						{
 							entryCount++;
 						}
@@ -4802,12 +4801,12 @@ namespace App.Core
 
 				int curFileOffset = (stream != null ? (int)stream.Position - TiffStartOffset : 0);
 				int fileOffsetOfEndOfEntries = GetEndOfEntries(curFileOffset, entryCount);
-				IGByteOrder byteOrder = (stream != null ? stream.a() : IGByteOrder.INTEL);
+				IGByteOrder byteOrder = (stream != null ? stream.ByteOrder : IGByteOrder.LITTLE_ENDIAN);
 
 				//Write the IFD entries
 				if (stream != null)
 				{
-					stream.b((short)entryCount);
+					stream.WriteInt16((short)entryCount);
 				}
 
 				for (int j = 0; j < metadata.Children.Count; j++)
@@ -4816,7 +4815,7 @@ namespace App.Core
 					{
 						metaLeaf = (ImGearMetadataLeaf)metadata.Children[j];
 
-						if ((ImGearNativeDataTypes)metaLeaf.NativeType != ImGearNativeDataTypes.NONE)
+						if ((ImGearNativeDataTypes)metaLeaf.NativeType != ImGearNativeDataTypes.UNKNOWN)
 						{
 							directoryEntry.Tag = (ushort)((ImGearMetadataNode)metaLeaf).Tag;
 							typeRecord = FindTypeMapping((ImGearNativeDataTypes)metaLeaf.NativeType);
@@ -4851,10 +4850,10 @@ namespace App.Core
 
 							if (stream != null)
 							{
-								stream.PageCollectionBase(directoryEntry.Tag);
-								stream.b(directoryEntry.Type);
-								stream.be(directoryEntry.Count);
-								stream.be(directoryEntry.Value);
+								stream.WriteUInt16(directoryEntry.Tag);
+								stream.WriteInt16(directoryEntry.Type);
+								stream.WriteInt32(directoryEntry.Count);
+								stream.WriteInt32(directoryEntry.Value);
 							}
 						}
 					}
@@ -4863,7 +4862,7 @@ namespace App.Core
 				//write out the next IFD offset
 				if (stream != null)
 				{
-					stream.be(NextIFDOffset);
+					stream.WriteInt32(NextIFDOffset);
 				}
 
 				if (stream != null)
@@ -4872,7 +4871,7 @@ namespace App.Core
 					for (int k = 0; k < metadata.Children.Count; k++)
 					{
 						metaLeaf = (ImGearMetadataLeaf)metadata.Children[k];
-						if ((ImGearNativeDataTypes)metaLeaf.NativeType != ImGearNativeDataTypes.NONE)
+						if ((ImGearNativeDataTypes)metaLeaf.NativeType != ImGearNativeDataTypes.UNKNOWN)
 						{
 							directoryEntry.Tag = (ushort)((ImGearMetadataNode)metaLeaf).Tag;
 							typeRecord = FindTypeMapping((ImGearNativeDataTypes)metaLeaf.NativeType);
@@ -4899,11 +4898,11 @@ namespace App.Core
 								{
 									fileOffsetOfEndOfEntries++;
 									byte zero = 0;
-									stream.c(zero);
+									stream.WriteByteValue(zero);
 								}
 
 								byte[] byteArray = EncodeValueBytes(typeRecord.a, directoryEntry.Count, byteOrder, metaLeaf.Data);
-								stream.d(byteArray);
+								stream.WriteBytes(byteArray);
 								fileOffsetOfEndOfEntries += dataSize;
 							}
 						}
@@ -4918,7 +4917,7 @@ namespace App.Core
 					sizeMeta++;
 					if (stream != null)
 					{
-						stream.c(zero);
+						stream.WriteByteValue(zero);
 					}
 				}
 
@@ -4984,7 +4983,7 @@ namespace App.Core
 			//Writes a row to a TIFF file
 			public override void EncodeAndWriteRow(EndianStream stream, short[] buffer, int offset, int length)
 			{
-				stream.b(buffer, offset, length);
+				stream.WriteInt16Array(buffer, offset, length);
 			}
 		}
 	}

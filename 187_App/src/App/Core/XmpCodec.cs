@@ -159,11 +159,11 @@ namespace App.Core
 			}
 			catch( ImGearException err )
 			{
-				ImGearWarning.ReturnWarning( ImGearErrorCodes.IG_ERR_FORMAT_INVALID, "XMP metadata parsing error: " + err.Message );
+				ImGearWarning.Warning( ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "XMP metadata parsing error: " + err.Message );
 			}
 			catch( XmlException err )
 			{
-				ImGearWarning.ReturnWarning( ImGearErrorCodes.IG_ERR_FORMAT_INVALID, "XMP metadata parsing error: " + err.Message );
+				ImGearWarning.Warning( ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "XMP metadata parsing error: " + err.Message );
 			}
 			return xmp;
 		}
@@ -181,7 +181,7 @@ namespace App.Core
 			// RDF element is mandatory,so if it is not found,throws a exception
 			if( bEnd == false )
 			{
-				ImGearException.ThrowError( ImGearErrorCodes.IG_ERR_FORMAT_INVALID, "XMP parsing error: rdf.RDF element not found." );
+				ImGearException.ThrowError( ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "XMP parsing error: rdf.RDF element not found." );
 			}
 
 			// ReadSubtree confines parsing to the rdf:RDF element. The first Read places the
@@ -310,7 +310,7 @@ namespace App.Core
 			// property replaces the earlier one rather than duplicating it.
 			childList.Children.Remove( uri );
 
-			ImGearMetadataTree newGroup = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP, (int)ImGearXMPTagIDs.IGXMP_Group, uri );
+			ImGearMetadataTree newGroup = new ImGearMetadataTree( ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.IGXMP_Group, uri );
 			childList.Children.Add( newGroup );
 
 			return newGroup;
@@ -324,14 +324,14 @@ namespace App.Core
 		private static ImGearMetadataTree CreateXMPSchema( string prefixName, string prefixValue )
 		{
 			//create new schema 
-			ImGearMetadataTree xmsList = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP, 
+			ImGearMetadataTree xmsList = new ImGearMetadataTree( ImGearMetadataFormats.XMP, 
 			                                                     (int)ImGearXMPTagIDs.IGXMP_Schema, prefixValue );
-			ImGearMetadataTree cList = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP, (int)ImGearXMPTagIDs.IGXMP_ChildList );
+			ImGearMetadataTree cList = new ImGearMetadataTree( ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.IGXMP_ChildList );
 			xmsList.Children.Add( cList );
 
-			ImGearMetadataLeaf leaf = new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+			ImGearMetadataLeaf leaf = new ImGearMetadataLeaf( ImGearMetadataFormats.XMP,
 			                                                  (int)ImGearXMPTagIDs.IGXMP_Prefix, "", 
-			                                                  ImGearNativeDataTypes.TME_UINT8, false );
+			                                                  ImGearNativeDataTypes.UINT8, false );
 			xmsList.Children.AddOrdered( leaf );
 
 			AddNamespaceEntry( xmsList, prefixName, prefixValue );
@@ -345,19 +345,19 @@ namespace App.Core
 		/// </summary>
 		internal static void AddNamespaceEntry( ImGearMetadataTree xmp, string propName, string propValue )
 		{
-			ImGearMetadataTree properties = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+			ImGearMetadataTree properties = new ImGearMetadataTree( ImGearMetadataFormats.XMP,
 			                                                      (int)ImGearXMPTagIDs.IGXMP_Properties );
 			xmp.Children.AddOrdered( properties );
 
-			ImGearMetadataLeaf name = new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+			ImGearMetadataLeaf name = new ImGearMetadataLeaf( ImGearMetadataFormats.XMP,
 			                                                  (int)ImGearXMPTagIDs.IGXMP_PropName,
-			                                                  propName, ImGearNativeDataTypes.TME_UINT8,
+			                                                  propName, ImGearNativeDataTypes.UINT8,
 			                                                  false );
 			properties.Children.AddOrdered( name );
             
-			ImGearMetadataLeaf val = new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+			ImGearMetadataLeaf val = new ImGearMetadataLeaf( ImGearMetadataFormats.XMP,
 			                                                 (int)ImGearXMPTagIDs.IGXMP_PropValue,
-			                                                 propValue, ImGearNativeDataTypes.TME_UINT8,
+			                                                 propValue, ImGearNativeDataTypes.UINT8,
 			                                                 false );
 			properties.Children.AddOrdered( val );
 		}
@@ -367,9 +367,9 @@ namespace App.Core
 			ImGearMetadataTree childList = GetNewSchemaXMP( xmp, nodeName, currNSList );
 			if( childList != null )
 			{
-				ImGearMetadataLeaf value = new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+				ImGearMetadataLeaf value = new ImGearMetadataLeaf( ImGearMetadataFormats.XMP,
 				                                                   (int)ImGearXMPTagIDs.IGXMP_PropSimpleValue,
-				                                                   nodeValue, ImGearNativeDataTypes.TME_UINT8,
+				                                                   nodeValue, ImGearNativeDataTypes.UINT8,
 				                                                   false );
 				childList.Children.Add( value );
 			}
@@ -383,13 +383,13 @@ namespace App.Core
 		{
 			AddSchemaToXMP( xmp, uri, currNSList );
 
-			ImGearMetadataTree childList = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+			ImGearMetadataTree childList = new ImGearMetadataTree( ImGearMetadataFormats.XMP,
 			                                                       (int)ImGearXMPTagIDs.IGXMP_Group, uri );
 			tmpTree.Children.Add( childList );
 
-			ImGearMetadataLeaf simpleValue = new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+			ImGearMetadataLeaf simpleValue = new ImGearMetadataLeaf( ImGearMetadataFormats.XMP,
 			                                                         (int)ImGearXMPTagIDs.IGXMP_PropSimpleValue,
-			                                                         value, ImGearNativeDataTypes.TME_UINT8,
+			                                                         value, ImGearNativeDataTypes.UINT8,
 			                                                         false );
 			childList.Children.Add( simpleValue );
 		}
@@ -439,7 +439,7 @@ namespace App.Core
 				string propName = xmlReader.Name;
 				AddSchemaToXMP( xmp, propName, currNSList );
  
-				ImGearMetadataTree newSchema = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+				ImGearMetadataTree newSchema = new ImGearMetadataTree( ImGearMetadataFormats.XMP,
 				                                                     (int)ImGearXMPTagIDs.IGXMP_Group, xmlReader.Name );
 				tmpTree.Children.Add( newSchema );
 
@@ -480,7 +480,7 @@ namespace App.Core
 				{
 					ImGearMetadataTree tree = xmp.Children[i]as ImGearMetadataTree;
 					// Every Properties subtree is expected to carry a PropValue leaf.
-					ImGearMetadataLeaf lf = tree.Children.GetLeaf( ImGearXMPTagIDs.IGXMP_PropValue ) as ImGearMetadataLeaf; 
+					ImGearMetadataLeaf lf = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropValue) as ImGearMetadataLeaf; 
 					if( lf.Data as string == uri )
 					{
 						res = tree;
@@ -518,7 +518,7 @@ namespace App.Core
 		{
 			if( node.Tag == (int)ImGearXMPTagIDs.IGXMP_Qualifier )
 			{
-				ImGearMetadataTree newTree = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP, (int)ImGearXMPTagIDs.IGXMP_PropOneValStruct );
+				ImGearMetadataTree newTree = new ImGearMetadataTree( ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.IGXMP_PropOneValStruct );
 
 				int i = 0;
 				ImGearMetadataLeaf simpleVal = null;
@@ -526,7 +526,7 @@ namespace App.Core
 				{
 					if( ( node.Children[i] is ImGearMetadataTree ) && ( node.Children[i].Name == "rdf:value" ) )
 					{
-						simpleVal = ( node.Children[i] as ImGearMetadataTree ).Children.GetLeaf( ImGearXMPTagIDs.IGXMP_PropSimpleValue );
+						simpleVal = ( node.Children[i] as ImGearMetadataTree ).Children.LookUp(ImGearXMPTagIDs.IGXMP_PropSimpleValue);
 						break;
 					}
 				}
@@ -551,7 +551,7 @@ namespace App.Core
 				{
 					if( ( p.Children[i] is ImGearMetadataTree ) && ( p.Children[i].Tag == (int)ImGearXMPTagIDs.IGXMP_Properties ) )
 					{
-						simpleVal = ( p.Children[i] as ImGearMetadataTree ).Children.GetLeaf( ImGearXMPTagIDs.IGXMP_PropName ) as ImGearMetadataLeaf;
+						simpleVal = ( p.Children[i] as ImGearMetadataTree ).Children.LookUp(ImGearXMPTagIDs.IGXMP_PropName) as ImGearMetadataLeaf;
 						// This "rdf" entry was added by AddSchemaToXMP when rdf:value was read. It
 						// is removed because the writer emits rdf:value itself.
 						if( ( simpleVal.Data as string ) == "rdf" )
@@ -613,7 +613,7 @@ namespace App.Core
 								// child fields of this element.
 								if( qualTree == null )
 								{
-									qualTree = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+									qualTree = new ImGearMetadataTree( ImGearMetadataFormats.XMP,
 									                              (int)ImGearXMPTagIDs.IGXMP_Qualifier );
 									tmpTree.Children.Add( qualTree );
 								}
@@ -641,7 +641,7 @@ namespace App.Core
 					{
 						if( qualTree == null )
 						{
-							qualTree = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+							qualTree = new ImGearMetadataTree( ImGearMetadataFormats.XMP,
 							                              (int)ImGearXMPTagIDs.IGXMP_Qualifier );
 							tmpTree.Children.Add( qualTree );
 						}
@@ -672,15 +672,15 @@ namespace App.Core
 					// to emit xml:lang.
 					if( lang != null )
 					{
-						ImGearMetadataLeaf lLang = new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+						ImGearMetadataLeaf lLang = new ImGearMetadataLeaf( ImGearMetadataFormats.XMP,
 						                                                   (int)ImGearXMPTagIDs.IGXMP_Lang, lang,
-						                                                   ImGearNativeDataTypes.TME_UINT8, false );
+						                                                   ImGearNativeDataTypes.UINT8, false );
 						tmpTree.Children.Add( lLang );
 					}
-					ImGearMetadataLeaf lVal = new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+					ImGearMetadataLeaf lVal = new ImGearMetadataLeaf( ImGearMetadataFormats.XMP,
 					                                                  (int)ImGearXMPTagIDs.IGXMP_PropSimpleValue,
 					                                                  xmlReader.Value,
-					                                                  ImGearNativeDataTypes.TME_UINT8, false );
+					                                                  ImGearNativeDataTypes.UINT8, false );
 					tmpTree.Children.Add( lVal );
 					bEnd = true;
 					break;
@@ -717,7 +717,7 @@ namespace App.Core
 
 			if( bEnd )
 			{
-				ImGearMetadataTree array = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP, tag );
+				ImGearMetadataTree array = new ImGearMetadataTree( ImGearMetadataFormats.XMP, tag );
 				tmpTree.Children.Add( array );
 				using( XmlReader subReader = xmlReader.ReadSubtree() )
 				{
@@ -740,7 +740,7 @@ namespace App.Core
 				switch( xmlReader.Name )
 				{
 				case "rdf:li":
-					ImGearMetadataTree list = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP, (int)ImGearXMPTagIDs.IGXMP_ArrayItem );
+					ImGearMetadataTree list = new ImGearMetadataTree( ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.IGXMP_ArrayItem );
 					tmpTree.Children.Add( list );
 					using( XmlReader subReader = xmlReader.ReadSubtree() )
 					{
@@ -797,11 +797,11 @@ namespace App.Core
 			}
 			catch( ImGearException err )
 			{
-				ImGearWarning.ReturnWarning( ImGearErrorCodes.IG_ERR_FORMAT_INVALID, "XMP metadata writing error: " + err.Message );
+				ImGearWarning.Warning( ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "XMP metadata writing error: " + err.Message );
 			}
 			catch( XmlException err )
 			{
-				ImGearWarning.ReturnWarning( ImGearErrorCodes.IG_ERR_FORMAT_INVALID, "XMP metadata writing error: " + err.Message );
+				ImGearWarning.Warning( ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "XMP metadata writing error: " + err.Message );
 			}
 
 			return data;
@@ -880,14 +880,14 @@ namespace App.Core
 		private static NamespaceDesc GetPrefixAndValueFromNode( ImGearMetadataTree tree )
 		{
 			string str = null;
-			ImGearMetadataLeaf data = tree.Children.GetLeaf( ImGearXMPTagIDs.IGXMP_PropName );
+			ImGearMetadataLeaf data = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropName);
 			if( data != null )
 			{
 				str = data.Data as string;
 			}
 
 			string uri = null;
-			data = tree.Children.GetLeaf( ImGearXMPTagIDs.IGXMP_PropValue );
+			data = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropValue);
 			if( data != null )
 			{
 				uri = data.Data as string;                    
@@ -1060,7 +1060,7 @@ namespace App.Core
 
 					xmlWriter.WriteStartElement(RDFNamespacePrefix, "li", RDFNamespaceURI);
 
-					ImGearMetadataLeaf lang = tree.Children.GetLeaf( ImGearXMPTagIDs.IGXMP_Lang );
+					ImGearMetadataLeaf lang = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_Lang);
 					if( lang != null )
 					{
 						string langVal = lang.Data as string;
@@ -1106,10 +1106,10 @@ namespace App.Core
 					if( tree.Children[i] is ImGearMetadataTree )
 					{
 						ImGearMetadataTree node = (ImGearMetadataTree)tree.Children[i];
-						ImGearMetadataLeaf val_leaf = node.Children.GetLeaf( ImGearXMPTagIDs.IGXMP_PropValue );
+						ImGearMetadataLeaf val_leaf = node.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropValue);
 						if( ( val_leaf.Data as string ) == name )
 						{
-							val_leaf = node.Children.GetLeaf( ImGearXMPTagIDs.IGXMP_PropName );
+							val_leaf = node.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropName);
 							if( val_leaf == null )
 							{
 								break;
@@ -1141,19 +1141,19 @@ namespace App.Core
 			ImGearMetadataTree meta = null;
 			switch( metaHead.Child.Format )
 			{
-			case ImGearMetadataFormats.IG_META_FORMAT_TIF:
-				meta = metaHead.LookUpMeta( new Enum[] { ImGearTIFTagIDs.IGTIF_XMP } ) as ImGearMetadataTree;
+			case ImGearMetadataFormats.TIF:
+				meta = metaHead.LookUpMeta( new Enum[] { ImGearTIFTagIDs.XMP } ) as ImGearMetadataTree;
 				break;
-			case ImGearMetadataFormats.IG_META_FORMAT_PSD:
+			case ImGearMetadataFormats.PSD:
 				meta = metaHead.LookUpMeta( new Enum[] { ImGearPSDTagIDs.IGPSD_BasicMetadata, ImGearPSDTagIDs.IGPSD_ResourceBlock, ImGearPSDTagIDs.IGPSD_XMPMetadata } ) as ImGearMetadataTree;
 				break;
-			case ImGearMetadataFormats.IG_META_FORMAT_JPG:
+			case ImGearMetadataFormats.JPG:
 				// In JPEG, the XMP lives in the first APP1 tree that contains an XAPMetadata
 				// subtree. Other APP1 segments, such as Exif, are passed over.
 				ImGearMetadataTree jpgTree = metaHead.Child as ImGearMetadataTree;
 				for( int i = 0; i < jpgTree.Children.Count; ++i )
 				{
-					if( jpgTree.Children[i].Tag == (int)ImGearJPEGTagIDs.IGJPG_APP1 )
+					if( jpgTree.Children[i].Tag == (int)ImGearJPEGTagIDs.APP1 )
 					{
 						if( jpgTree.Children[i] is ImGearMetadataTree )
 						{
@@ -1184,40 +1184,40 @@ namespace App.Core
 		{
 			if( metaHead.Child == null )
 			{
-				ImGearException.ThrowError( ImGearErrorCodes.IG_ERR_DATA_AREA, "This page does not have metadata." );
+				ImGearException.ThrowError( ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "This page does not have metadata." );
 			}
 			ImGearMetadataTree meta = metaHead.Child as ImGearMetadataTree;
 			switch( metaHead.Child.Format )
 			{
-			case ImGearMetadataFormats.IG_META_FORMAT_TIF:
-				meta.Children.Remove( (int)ImGearTIFTagIDs.IGTIF_XMP );
+			case ImGearMetadataFormats.TIF:
+				meta.Children.Remove( (int)ImGearTIFTagIDs.XMP );
 				if( xmp == null )
 				{
 					break;
 				}
-				xmp.Format = ImGearMetadataFormats.IG_META_FORMAT_TIF;
-				xmp.Tag = (int)ImGearTIFTagIDs.IGTIF_XMP;
+				xmp.Format = ImGearMetadataFormats.TIF;
+				xmp.Tag = (int)ImGearTIFTagIDs.XMP;
 				meta.Children.AddOrdered( xmp );
 				break;
-			case ImGearMetadataFormats.IG_META_FORMAT_PSD:
+			case ImGearMetadataFormats.PSD:
 				// The PSD path runs through BasicMetadata to a ResourceBlock named "XMP".
-				ImGearMetadataTree resources = meta.GetTree( new IGMetadataTreeDesc[] { new IGMetadataTreeDesc( ImGearMetadataFormats.IG_META_FORMAT_PSD, ImGearPSDTagIDs.IGPSD_BasicMetadata ),
-				                                  new IGMetadataTreeDesc( ImGearMetadataFormats.IG_META_FORMAT_PSD, ImGearPSDTagIDs.IGPSD_ResourceBlock, "XMP" ) } );
+				ImGearMetadataTree resources = meta.GetTree( new IGMetadataTreeDesc[] { new IGMetadataTreeDesc( ImGearMetadataFormats.PSD, ImGearPSDTagIDs.IGPSD_BasicMetadata ),
+				                                  new IGMetadataTreeDesc( ImGearMetadataFormats.PSD, ImGearPSDTagIDs.IGPSD_ResourceBlock, "XMP" ) } );
 				resources.Children.Remove( (int)ImGearPSDTagIDs.IGPSD_XMPMetadata );
 				if( xmp == null )
 				{
 					break;
 				}
-				xmp.Format = ImGearMetadataFormats.IG_META_FORMAT_PSD;
+				xmp.Format = ImGearMetadataFormats.PSD;
 				xmp.Tag = (int)ImGearPSDTagIDs.IGPSD_XMPMetadata;
 				resources.Children.AddOrdered( xmp );
 				break;
-			case ImGearMetadataFormats.IG_META_FORMAT_JPG:
+			case ImGearMetadataFormats.JPG:
 				ImGearMetadataTree jpgTree = metaHead.Child as ImGearMetadataTree;
 				ImGearMetadataTree app1 = null;
 				for( int i = 0; i < jpgTree.Children.Count; ++i )
 				{
-					if( jpgTree.Children[i].Tag == (int)ImGearJPEGTagIDs.IGJPG_APP1 )
+					if( jpgTree.Children[i].Tag == (int)ImGearJPEGTagIDs.APP1 )
 					{
 						if( jpgTree.Children[i] is ImGearMetadataTree )
 						{
@@ -1239,15 +1239,15 @@ namespace App.Core
 				}
 				if( xmp != null )
 				{
-					ImGearMetadataTree xapMeta = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_JPG, (int)ImGearJPEGTagIDs.IGJPG_APP1 );
+					ImGearMetadataTree xapMeta = new ImGearMetadataTree( ImGearMetadataFormats.JPG, (int)ImGearJPEGTagIDs.APP1 );
 					jpgTree.Children.AddOrdered( xapMeta );
 					// This namespace string is the APP1 header that marks the segment as XMP.
 					string nsURI = "http://ns.adobe.com/xap/1.0/";
-					ImGearMetadataLeaf hdr = new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_JPG,
+					ImGearMetadataLeaf hdr = new ImGearMetadataLeaf( ImGearMetadataFormats.JPG,
 					                                                 (int)ImGearJPEGTagIDs.IGJPG_XAPMetadataHdr,
-					                                                 nsURI, ImGearNativeDataTypes.TME_UINT8, true );
+					                                                 nsURI, ImGearNativeDataTypes.UINT8, true );
 					xapMeta.Children.Add( hdr );
-					xmp.Format = ImGearMetadataFormats.IG_META_FORMAT_JPG;
+					xmp.Format = ImGearMetadataFormats.JPG;
 					xmp.Tag = (int)ImGearJPEGTagIDs.IGJPG_XAPMetadata;
 					xapMeta.Children.AddOrdered( xmp );
 				}
@@ -1287,15 +1287,15 @@ namespace App.Core
 			ImGearMetadataTree node = xmp.Children.GetTree( xmpString );
 			if( node == null )
 			{
-				node = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+				node = new ImGearMetadataTree( ImGearMetadataFormats.XMP,
 				                               (int)ImGearXMPTagIDs.IGXMP_Group, xmpString );
 				xmp.Children.Add( node );
 			}
 			// AddOrReplace keeps one simple value per group, so repeated calls overwrite rather
 			// than accumulate.
-			node.Children.AddOrReplace( new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+			node.Children.AddOrReplace( new ImGearMetadataLeaf( ImGearMetadataFormats.XMP,
 			                                           (int)ImGearXMPTagIDs.IGXMP_PropSimpleValue, val,
-			                                           ImGearNativeDataTypes.TME_UINT8, false ) );
+			                                           ImGearNativeDataTypes.UINT8, false ) );
 		}
 
 		internal static void SetArrayProperty( ImGearMetadataTree xmp, string prefixName, string schema, Array val, ImGearXMPTagIDs arrayType )
@@ -1304,7 +1304,7 @@ namespace App.Core
 			ImGearMetadataTree node = xmp.Children.GetTree( xmpString );
 			if( node == null )
 			{
-				node = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+				node = new ImGearMetadataTree( ImGearMetadataFormats.XMP,
 				                               (int)ImGearXMPTagIDs.IGXMP_Group, xmpString );
 				xmp.Children.Add( node );
 			}
@@ -1312,25 +1312,25 @@ namespace App.Core
 			// Each element is stored through ToString. For example, {8, 8, 8} gives three items of
 			// "8", and an empty array leaves an empty array node.
 			node.Children.Clear();
-			ImGearMetadataTree arrayNode = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+			ImGearMetadataTree arrayNode = new ImGearMetadataTree( ImGearMetadataFormats.XMP,
 			                                                       (int)arrayType );
 			node.Children.Add( arrayNode );
 			// val must not be null. Its Length gives the number of ArrayItem nodes.
 			for( int i = 0; i < val.Length; ++i )
 			{
-				ImGearMetadataTree arrayValueNode = new ImGearMetadataTree( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+				ImGearMetadataTree arrayValueNode = new ImGearMetadataTree( ImGearMetadataFormats.XMP,
 				                                                            (int)ImGearXMPTagIDs.IGXMP_ArrayItem );
 				arrayNode.Children.Add( arrayValueNode );
-				arrayValueNode.Children.Add( new ImGearMetadataLeaf( ImGearMetadataFormats.IG_META_FORMAT_XMP,
+				arrayValueNode.Children.Add( new ImGearMetadataLeaf( ImGearMetadataFormats.XMP,
 				                                                     (int)ImGearXMPTagIDs.IGXMP_PropSimpleValue,
 				                                                     val.GetValue( i ).ToString(),
-				                                                     ImGearNativeDataTypes.TME_UINT8, false ) );                                                                           
+				                                                     ImGearNativeDataTypes.UINT8, false ) );                                                                           
 			}
 		}
 
 		internal static void UpdateTagInXMP( ImGearMetadataTree tmpTree, ImGearMetadataTree xmp, Enum tag, string schema, string name )
 		{
-			ImGearMetadataLeaf fill = tmpTree.Children.GetLeaf( tag );
+			ImGearMetadataLeaf fill = (tmpTree.Children.LookUp(tag) as ImGearMetadataLeaf);
 			// A missing tag or a null value removes the property, so XMP does not keep a value the
 			// source no longer has.
 			if( ( fill == null ) || ( fill.Data == null ) )
@@ -1345,7 +1345,7 @@ namespace App.Core
 
 		internal static void UpdateArrayTagInXMP( ImGearMetadataTree tmpTree, ImGearMetadataTree xmp, Enum tag, string schema, string name, ImGearXMPTagIDs arrayTag )
 		{
-			ImGearMetadataLeaf fill = tmpTree.Children.GetLeaf( tag );
+			ImGearMetadataLeaf fill = (tmpTree.Children.LookUp(tag) as ImGearMetadataLeaf);
 			// Only array data is copied. A scalar in the tag removes the property.
 			if( ( fill == null ) || !( fill.Data is Array ) )
 			{
@@ -1371,18 +1371,18 @@ namespace App.Core
 				return;
 			}
 			
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_ImageWidth, "tiff", "ImageWidth" );
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_ImageLength, "tiff", "ImageLength" );
-			UpdateArrayTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_BitsPerSample, "tiff", "BitsPerSample", ImGearXMPTagIDs.IGXMP_PropArraySeq );
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_Compression, "tiff", "Compression" );
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_PhotoMetrInterpre, "tiff", "PhotometricInterpretation" );
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_SamplesPerPixel, "tiff", "SamplesPerPixel" );
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_PlanarConfig, "tiff", "PlanarConfiguration" );
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_XResolution, "tiff", "XResolution" );
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_YResolution, "tiff", "YResolution" );
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_ResolutionUnit, "tiff", "ResolutionUnit" );
-			UpdateArrayTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_YCbCrSubSampling, "tiff", "YCbCrSubSampling", ImGearXMPTagIDs.IGXMP_PropArraySeq );
-			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IGTIF_YCbCrPositioning, "tiff", "YCbCrPositioning" );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IMAGE_WIDTH, "tiff", "ImageWidth" );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.IMAGE_HEIGHT, "tiff", "ImageLength" );
+			UpdateArrayTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.BITS_PER_SAMPLE, "tiff", "BitsPerSample", ImGearXMPTagIDs.IGXMP_PropArraySeq );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.COMPRESSION, "tiff", "Compression" );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.PHOTO_INTERP, "tiff", "PhotometricInterpretation" );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.SAMPLES_PER_PIXEL, "tiff", "SamplesPerPixel" );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.PLANAR_CONFIG, "tiff", "PlanarConfiguration" );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.X_RES, "tiff", "XResolution" );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.Y_RES, "tiff", "YResolution" );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.RES_UNIT, "tiff", "ResolutionUnit" );
+			UpdateArrayTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.YCBCR_SUBSAMPLING, "tiff", "YCbCrSubSampling", ImGearXMPTagIDs.IGXMP_PropArraySeq );
+			UpdateTagInXMP( xmp, tiffTree, ImGearTIFTagIDs.YCBCR_POS, "tiff", "YCbCrPositioning" );
 		}
 
 		internal static void CopyExifProperties( ImGearMetadataTree meta, ImGearMetadataTree xmp )

@@ -87,8 +87,8 @@ namespace App.Core
 
 			newJpegPage = new ImGearRasterPage(sofSegment.Width, sofSegment.Height, c, pixelDepths, false);
 
-			if (formatHeader.a() != null)
-				newJpegPage.Metadata.Child = (ImGearMetadataNode)formatHeader.a();
+			if (formatHeader.Metadata != null)
+				newJpegPage.Metadata.Child = (ImGearMetadataNode)formatHeader.Metadata;
 
 			// Starts with an empty resolution (0/1 by 0/1, units 0) so that the checks below can
 			// tell whether EXIF supplied a value.
@@ -119,7 +119,7 @@ namespace App.Core
 			}
 
 			// optional ICC profile reading
-			byte[] icc = this.ReadIccProfile(formatHeader.a());
+			byte[] icc = this.ReadIccProfile(formatHeader.Metadata);
 			// A profile that fails to parse only raises a warning, so the page still loads without
 			// a colour profile.
 			if (icc != null)
@@ -130,7 +130,7 @@ namespace App.Core
 				}
 				catch (Exception ex)
 				{
-					ImGearWarning.a((ImGearErrorCodes)36, ex.Message);
+					ImGearWarning.Warning((ImGearErrorCodes)36, ex.Message);
 				}
 			}
 			return newJpegPage;
@@ -205,7 +205,7 @@ namespace App.Core
 				if (child is ImGearMetadataTree && child.Tag == 0xFFE2)
 				{
 					ImGearMetadataLeaf leaf;
-					leaf = ((ImGearMetadataTree)child).Children.a((ImGearJPEGTagIDs)394);
+					leaf = (((ImGearMetadataTree)child).Children.LookUp((ImGearJPEGTagIDs)394) as ImGearMetadataLeaf);
 					// The leaf data is cast straight to byte, so a leaf 394 with any other value
 					// type throws here.
 					byte num = (byte)leaf.Data;
@@ -238,7 +238,7 @@ namespace App.Core
 						// offset 100 of a 150-byte buffer.
 						if (result != null)
 						{
-							result = (byte[])ArrayHelper.a(result, result.Length + num);
+							result = (byte[])ArrayResizer.Resize(result, result.Length + num);
 						}
 						else
 						{
@@ -249,7 +249,7 @@ namespace App.Core
 				}
 				else
 				{
-					ImGearWarning.a((ImGearErrorCodes)36, "ICC profile data is broken");
+					ImGearWarning.Warning((ImGearErrorCodes)36, "ICC profile data is broken");
 				}
 			}
 			// Returns null when there are no APP2 segments or the chunk check fails.
@@ -293,8 +293,8 @@ namespace App.Core
 			if (!stream.CheckLength(2))
 				return false;
 
-			stream.a((IGByteOrder)1);
-			ushort tmpShort = (ushort)stream.a();
+			stream.ByteOrder = (IGByteOrder)1;
+			ushort tmpShort = (ushort)stream.ReadInt16();
 
 			if (tmpShort == 0xFFD8)
 				return true;
@@ -366,7 +366,7 @@ namespace App.Core
 				jpegFormatHeader = this.DecodeHeader(igStream, PageNum, false, FrmtOptions);
 				igPage = this.CreatePage(jpegFormatHeader);  
 				// The palette has to be set before AllocateImage so the buffer matches it.
-				igPage.DIB.Palette = jpegFormatHeader.a();
+				igPage.DIB.Palette = jpegFormatHeader.Palette;
 
 				igPage.DIB.AllocateImage();
 				this.DecodePixels(igPage, igStream, jpegFormatHeader);
@@ -375,7 +375,7 @@ namespace App.Core
 				// DecodePixels refreshes the header's metadata.
 				if (((int)Options & 1) != 0 && igPage.Metadata != null)
 				{
-					igPage.Metadata.Child = (ImGearMetadataNode)jpegFormatHeader.a();
+					igPage.Metadata.Child = (ImGearMetadataNode)jpegFormatHeader.Metadata;
 				}
 			}
 			else
@@ -403,12 +403,12 @@ namespace App.Core
 		public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase UniHdr)
 		{
 			JpegFormat2.JpegHeaderData JPEGFormatHeader = (JpegFormat2.JpegHeaderData)UniHdr;
-			DibBuffer igImage = (DibBuffer)page.DIB;
+			ArrayDIB igImage = (ArrayDIB)page.DIB;
 			// The header read left the stream past the markers, so decoding restarts from the
 			// offset where the header began.
-			stream.Seek(JPEGFormatHeader.StartOffset, IGSeekOrigin.Begin);
+			stream.Seek(JPEGFormatHeader.StartOffset, IGSeekOrigin.BEGIN);
 			JpegFormat.b(igImage, stream, JPEGFormatHeader.JPEGHeader);
-			JPEGFormatHeader.a(JPEGFormatHeader.JPEGHeader.Metadata);
+			JPEGFormatHeader.Metadata = JPEGFormatHeader.JPEGHeader.Metadata;
 		}
 		#endregion // Abstract Members Overrides
 
@@ -520,7 +520,7 @@ namespace App.Core
 				JpegFormat.aa jpegLoadSettings = new JpegFormat.aa();
 
 				this.JPEGHeader = jpeg.a(stream, jpegLoadSettings);
-				base.a(this.JPEGHeader.Metadata);
+				base.Metadata = this.JPEGHeader.Metadata;
 			}
 			
 			/// <summary>
@@ -628,11 +628,11 @@ namespace App.Core
 		{
 			// The container header is always read from the start of the stream, whatever the
 			// current position.
-			igStream.Seek(0, IGSeekOrigin.Begin);
+			igStream.Seek(0, IGSeekOrigin.BEGIN);
 
 			ContainerFormat.ContainerHeader result = new ContainerFormat.ContainerHeader();
-			result.a.file_id = (ushort)igStream.a();
-			result.a.format_count = igStream.a();
+			result.a.file_id = (ushort)igStream.ReadInt16();
+			result.a.format_count = igStream.ReadInt16();
 			CLPRECORD head = default(CLPRECORD);
 			head.format_id = 0;
 			head.offset = 0;
@@ -641,17 +641,17 @@ namespace App.Core
 			// appears, no bitmap header is read and the result has no inner handler.
 			for (int i = 0; i < result.a.format_count; i++)
 			{
-				head.format_id = (ushort)igStream.a();
-				head.data_size = igStream.b9();
-				head.offset = igStream.b9();
-				head.name = igStream.c(79);
+				head.format_id = (ushort)igStream.ReadInt16();
+				head.data_size = igStream.ReadInt32();
+				head.offset = igStream.ReadInt32();
+				head.name = igStream.ReadBytes(79);
 				if (head.format_id == 8)
 					break;
 			}
 			if (head.format_id == 8)
 			{
 				BmpFormat p = new BmpFormat();
-				igStream.Seek(head.offset, IGSeekOrigin.Begin);
+				igStream.Seek(head.offset, IGSeekOrigin.BEGIN);
 				BmpFormat.BmpFormatOptions options = (BmpFormat.BmpFormatOptions)frmtOptions;
 				result.kh = p;
 				result.ki = (BmpFormat.BmpPageHeader)p.DecodeHeader(igStream, PageNum, true, options);
@@ -660,7 +660,7 @@ namespace App.Core
 				// pixel data starts at the colour masks.
 				if (this.IsBitFields32(data))
 				{
-					igStream.Seek(-sizeof(int) * 3, IGSeekOrigin.Current);
+					igStream.Seek(-sizeof(int) * 3, IGSeekOrigin.CURRENT);
 				}
 				data = null;
 				if (ReadMetaData)
@@ -699,12 +699,12 @@ namespace App.Core
 		{
 			// The signature 0xC350 is read little-endian, which is why the byte order is set
 			// before reading.
-			igStream.a((IGByteOrder)0);
-			igStream.Seek(0, IGSeekOrigin.Begin);
+			igStream.ByteOrder = (IGByteOrder)0;
+			igStream.Seek(0, IGSeekOrigin.BEGIN);
 			if (!igStream.CheckLength(2))
 				return false;
 
-			if (0xC350 == (ushort)igStream.a())
+			if (0xC350 == (ushort)igStream.ReadInt16())
 			{
 				return true;
 			}
@@ -732,7 +732,7 @@ namespace App.Core
 
 			// Takes the bitmap header's metadata for the container header once the page has been
 			// created.
-			header.a(header.ki.a());
+			header.Metadata = header.ki.a();
 
 			return returnValue;
 		}
@@ -774,13 +774,13 @@ namespace App.Core
 				// Thumbnails stored in EXIF are TIFF data, so the TIFF filter (format 20) does the
 				// reading.
 				TiffCodec tiffFilter = (TiffCodec)ImGearFileFormats.Filters.Get((ImGearFormats)20);
-				this.a = tiffFilter.a(stream, metadata, ExifDataOffset);
+				this.a = tiffFilter.ReadHeaderFromMetadata(stream, metadata, ExifDataOffset);
 			}
 
 			public void Read(EndianStream stream)
 			{
 				TiffCodec tiffFilter = (TiffCodec)ImGearFileFormats.Filters.Get((ImGearFormats)20);
-				this.a = tiffFilter.a(stream, ((ImageFormatBase)tiffFilter).GetOptions(), new ImGearLoadOptions());
+				this.a = tiffFilter.ReadPageHeader(stream, ((ImageFormatBase)tiffFilter).GetOptions(), new ImGearLoadOptions());
 			}
 
 			// Summary:

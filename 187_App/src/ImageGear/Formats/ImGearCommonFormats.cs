@@ -17,9 +17,9 @@ namespace ImageGear.Formats
 		/// </summary>
 		public static void Initialize()
 		{
-			ImGearLicense.AddLicense(ImGearLicenseFeature.COMMON_FORMAT, "Common Formats component") ;
+			ImGearLicense.RequireFeature(ImGearLicenseFeature.FORMATS_COMMON, "Common Formats component") ;
 			RegisterFormats(ImGearFileFormats.Filters);
-			RegisterFormats(ImGearFileFormats.GetInternalFilters());
+			RegisterFormats(ImGearFileFormats.DefaultFilters);
 		}
 
 		static private void RegisterFormats(ImGearFileFilters fileFilters)
