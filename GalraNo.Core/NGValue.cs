@@ -82,6 +82,12 @@ namespace GalraNo.Core
             return DigitsOf(GetString());
         }
 
+        /// <summary>The phone number as stored: its digits alone ((555) 123-4567 gives 5551234567).</summary>
+        public string GetNGPhone()
+        {
+            return DigitsOf(GetString());
+        }
+
         private static string DigitsOf(string text)
         {
             System.Text.StringBuilder digits = new System.Text.StringBuilder();

@@ -51,6 +51,23 @@ namespace GalraNo.Data
             {
                 get { return false; }
             }
+
+            /// <summary>The server's own time zone (its Olson name where the system gives one).</summary>
+            public string LocalOlsonZoneName
+            {
+                get { return System.TimeZoneInfo.Local.Id; }
+            }
+
+            /// <summary>
+            /// The UTC time in the named zone and that zone's short name at that time (its daylight
+            /// or standard name).
+            /// </summary>
+            public void GetLocalizedInfo(System.DateTime utcTime, string olsonZoneName, ref System.DateTime localTime, ref string zoneShortName)
+            {
+                var zone = System.TimeZoneInfo.FindSystemTimeZoneById(olsonZoneName);
+                localTime = System.TimeZoneInfo.ConvertTimeFromUtc(System.DateTime.SpecifyKind(utcTime, System.DateTimeKind.Utc), zone);
+                zoneShortName = zone.IsDaylightSavingTime(localTime) ? zone.DaylightName : zone.StandardName;
+            }
         }
     }
 }

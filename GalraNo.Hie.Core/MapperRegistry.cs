@@ -8,6 +8,8 @@ namespace GalraNo.Hie.Core
     public interface IMapperRegistry
     {
         TDestination Map<TDestination>(object source);
+
+        TDestination Map<TSource, TDestination>(TSource source);
     }
 
     /// <summary>Two sources that one mapping takes together (for example a message and the configuration it is mapped with).</summary>
@@ -45,6 +47,12 @@ namespace GalraNo.Hie.Core
                 var arguments = mapperInterface.GetGenericArguments();
                 mappers[Tuple.Create(arguments[0], arguments[1])] = mapper;
             }
+        }
+
+        /// <summary>The source mapped by the mapper registered for its (run-time) type and the destination.</summary>
+        public TDestination Map<TSource, TDestination>(TSource source)
+        {
+            return Map<TDestination>(source);
         }
 
         public TDestination Map<TDestination>(object source)

@@ -27,6 +27,19 @@ namespace GalraNo.Hie.Core
             return GalraNoXmlSerializer.DeserializeFromFile<T>(filePath);
         }
 
+        /// <summary>The object as XML text.</summary>
+        public string SerializeToString<T>(T value)
+        {
+            var settings = new XmlWriterSettings { Indent = true, OmitXmlDeclaration = true };
+            using (var writer = new StringWriter())
+            using (var xmlWriter = XmlWriter.Create(writer, settings))
+            {
+                new XmlSerializer(typeof(T)).Serialize(xmlWriter, value);
+                xmlWriter.Flush();
+                return writer.ToString();
+            }
+        }
+
         public void SerializeToFile<T>(T value, string filePath)
         {
             GalraNoXmlSerializer.SerializeToFile(value, filePath);

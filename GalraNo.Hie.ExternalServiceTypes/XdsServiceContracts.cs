@@ -135,5 +135,10 @@ namespace GalraNo.Hie.ExternalServiceTypes
         [XmlSerializerFormat]
         [OperationContract(Action = "urn:ihe:iti:2007:ProvideAndRegisterDocumentSet-b", ReplyAction = "urn:ihe:iti:2007:ProvideAndRegisterDocumentSet-bResponse")]
         DocumentRepository_ProvideAndRegisterDocumentSetbResponse DocumentRepository_ProvideAndRegisterDocumentSetb(DocumentRepository_ProvideAndRegisterDocumentSetbRequest request);
+
+        /// <summary>Retrieve document set (ITI-43).</summary>
+        [XmlSerializerFormat]
+        [OperationContract(Action = "urn:ihe:iti:2007:RetrieveDocumentSet", ReplyAction = "urn:ihe:iti:2007:RetrieveDocumentSetResponse")]
+        DocumentRepository_RetrieveDocumentSetResponse DocumentRepository_RetrieveDocumentSet(DocumentRepository_RetrieveDocumentSetRequest request);
     }
 }

@@ -50,6 +50,11 @@ namespace GalraNo.Hie.Gateway.Contracts
         {
         }
 
+        public MessageResponse(TStatus status)
+            : base(status)
+        {
+        }
+
         public MessageResponse(TStatus status, TValue value)
             : base(status)
         {
@@ -81,6 +86,8 @@ namespace GalraNo.Hie.Gateway.Contracts
     [DataContract]
     public class UserContextDto
     {
+        public string Profile { get; set; }
+        public System.Guid InterfaceId { get; set; }
         [DataMember]
         public System.Guid CqmProviderId { get; set; }
 
@@ -97,7 +104,7 @@ namespace GalraNo.Hie.Gateway.Contracts
         public string PracticeId { get; set; }
 
         [DataMember]
-        public string PersonId { get; set; }
+        public System.Guid PersonId { get; set; }
 
         [DataMember]
         public string ExternalSystemId { get; set; }

@@ -24,5 +24,14 @@ namespace GalraNo.Interfaces.Common
 
         /// <summary>How long the agent has been running.</summary>
         public TimeSpan UpTime { get; set; }
+
+        /// <summary>Ticks the last message spent in its DTL (data transformation).</summary>
+        public long DTLTime { get; set; }
+
+        /// <summary>Ticks the last message spent in the business logic.</summary>
+        public long BusinessLogicTime { get; set; }
+
+        /// <summary>How long the last message took as a whole.</summary>
+        public TimeSpan MessageWorkTime { get; set; }
     }
 }

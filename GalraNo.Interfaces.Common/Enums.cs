@@ -113,7 +113,11 @@ namespace GalraNo.Interfaces.Common
             WAITING,
             WORKABLE,
             Waiting,
-            Warning
+            Warning,
+
+            // States the HIE gateway's EDXL import names that no source gives; only their uniqueness matters.
+            HeldInQueue,
+            Exception
         }
     }
 
@@ -410,31 +414,50 @@ namespace GalraNo.Interfaces.Common
         m_nPurposeMEDICATIONS
     }
 
-    /// <summary>Coding systems of clinical codes.</summary>
-    public enum CodingSystem
+    /// <summary>
+    /// Coding systems of clinical codes: each one's OID (Identifier) and name, as HL7 and the HITSP
+    /// specifications register them.
+    /// </summary>
+    public sealed class CodingSystem
     {
-        CdcRaceEthnicity,
-        CdcRec,
-        Cdt,
-        Cpt4,
-        Cvx_CCDA,
-        Direct,
-        Hcpcs,
-        Hl7AdministrativeGender,
-        Icd10,
-        Icd10ProcedureCode,
-        Icd9,
-        Icd9ProcedureCode,
-        Identifier,
-        IsoLanguage,
-        Loinc,
-        Name,
-        NdfRt,
-        Npi,
-        PayerSop,
-        RxNorm,
-        SnomedCt,
-        Unii
+        public static readonly CodingSystem CdcRaceEthnicity = new CodingSystem("2.16.840.1.113883.6.238", "CDC Race and Ethnicity");
+        public static readonly CodingSystem CdcRec = CdcRaceEthnicity;
+        public static readonly CodingSystem Cdt = new CodingSystem("2.16.840.1.113883.6.13", "CDT-2");
+        public static readonly CodingSystem Cpt4 = new CodingSystem("2.16.840.1.113883.6.12", "CPT-4");
+        public static readonly CodingSystem Cvx_CCDA = new CodingSystem("2.16.840.1.113883.12.292", "CVX");
+        // The id root the gateway writes and reads for Direct addresses; no source gives it, so
+        // this one is a new UUID-based OID (the 2.25 arc) and only has to differ from the others.
+        public static readonly CodingSystem Direct = new CodingSystem("2.25.60224026895584099843810239206801698193", "Direct Address");
+        public static readonly CodingSystem Hcpcs = new CodingSystem("2.16.840.1.113883.6.285", "HCPCS");
+        public static readonly CodingSystem Hl7AdministrativeGender = new CodingSystem("2.16.840.1.113883.5.1", "AdministrativeGender");
+        public static readonly CodingSystem Icd10 = new CodingSystem("2.16.840.1.113883.6.90", "ICD-10-CM");
+        public static readonly CodingSystem Icd10ProcedureCode = new CodingSystem("2.16.840.1.113883.6.4", "ICD-10-PCS");
+        public static readonly CodingSystem Icd9 = new CodingSystem("2.16.840.1.113883.6.103", "ICD-9-CM");
+        public static readonly CodingSystem Icd9ProcedureCode = new CodingSystem("2.16.840.1.113883.6.104", "ICD-9-CM Procedures");
+        public static readonly CodingSystem IsoLanguage = new CodingSystem("2.16.840.1.113883.6.121", "Language");
+        public static readonly CodingSystem Loinc = new CodingSystem("2.16.840.1.113883.6.1", "LOINC");
+        public static readonly CodingSystem NdfRt = new CodingSystem("2.16.840.1.113883.3.26.1.5", "NDF-RT");
+        public static readonly CodingSystem Npi = new CodingSystem("2.16.840.1.113883.4.6", "NPI");
+        public static readonly CodingSystem PayerSop = new CodingSystem("2.16.840.1.113883.3.221.5", "Source of Payment Typology");
+        public static readonly CodingSystem RxNorm = new CodingSystem("2.16.840.1.113883.6.88", "RxNorm");
+        public static readonly CodingSystem SnomedCt = new CodingSystem("2.16.840.1.113883.6.96", "SNOMED CT");
+        public static readonly CodingSystem Unii = new CodingSystem("2.16.840.1.113883.4.9", "UNII");
+
+        private CodingSystem(string identifier, string name)
+        {
+            Identifier = identifier;
+            Name = name;
+        }
+
+        /// <summary>The coding system's OID.</summary>
+        public string Identifier { get; private set; }
+
+        public string Name { get; private set; }
+
+        public override string ToString()
+        {
+            return Name;
+        }
     }
 
     /// <summary>Operations of the HIE gateway, written to its audit trail.</summary>

@@ -16,7 +16,19 @@ namespace GalraNo.Interfaces.Common
             LoadXml("<iREM/>");
         }
 
+        /// <summary>A message that no agent is building (the gateway fills one to hand to an agent).</summary>
+        public EZiREM()
+            : this(null)
+        {
+        }
+
         public AgentInfo AgentInfo { get; private set; }
+
+        /// <summary>The message's purpose (its header/purpose node).</summary>
+        public Purpose Purpose
+        {
+            get { return (Purpose)System.Enum.Parse(typeof(Purpose), GetNodeValue("/iREM/header/purpose"), true); }
+        }
 
         /// <summary>Validates the message against the schemas loaded into it (the iREM schema is not in the repository).</summary>
         public void Validate()

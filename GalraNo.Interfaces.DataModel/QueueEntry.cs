@@ -16,6 +16,7 @@ namespace GalraNo.Interfaces.DataModel
         public QueueEntry(AgentInfo agentInfo, QueueEntryCollection collection, SmartRow row)
             : base(agentInfo, row)
         {
+            ParentCollection = collection;
         }
 
         public Guid QueueID { get { return innerDR["queue_id"].GetSysGuid(); } set { SetProperty(innerDR, "queue_id", value); } }
@@ -43,6 +44,12 @@ namespace GalraNo.Interfaces.DataModel
         public string RecepEnterpriceId { get { return innerDR["recipient_enterprise_id"].GetString(); } set { SetProperty(innerDR, "recipient_enterprise_id", value); } }
         public DateTime CreateTimeStamp { get { return innerDR["create_timestamp"].GetDateTime(); } set { SetProperty(innerDR, "create_timestamp", value); } }
         public DateTime ModifyTimeStamp { get { return innerDR["modify_timestamp"].GetDateTime(); } set { SetProperty(innerDR, "modify_timestamp", value); } }
+        public Guid ClinicalID { get { return innerDR["clinical_id"].GetSysGuid(); } set { SetProperty(innerDR, "clinical_id", value); } }
+        public string ExternalMsg { get { return innerDR["external_msg"].GetString(); } set { SetProperty(innerDR, "external_msg", value); } }
+        public string Activity { get { return innerDR["activity"].GetString(); } set { SetProperty(innerDR, "activity", value); } }
+
+        /// <summary>The collection the entry was added to (its Commit writes the entry).</summary>
+        public QueueEntryCollection ParentCollection { get; internal set; }
     }
 
     /// <summary>New entries of the interface queue, written to intrf_queue by Commit.</summary>
@@ -69,6 +76,7 @@ namespace GalraNo.Interfaces.DataModel
 
         public override void AddToCollection(QueueEntry entry)
         {
+            entry.ParentCollection = this;
             queueDT.Add(entry.InnerRow);
             Add(entry);
         }

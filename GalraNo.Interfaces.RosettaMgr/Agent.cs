@@ -32,6 +32,9 @@ namespace GalraNo.Interfaces.RosettaMgr
 
         public bool IsNew { get; private set; }
 
+        /// <summary>The agent's type definition (direction, DTL format, processing type), where it was looked up.</summary>
+        public AgentTypeInfo AgentType { get; set; }
+
         public ConfigManager.AgentInformation Information { get; private set; }
 
         public string Name { get { return Information.Name; } }

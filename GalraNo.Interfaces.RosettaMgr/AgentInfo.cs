@@ -9,7 +9,7 @@ namespace GalraNo.Interfaces.Common
     /// built from the agent options of RosettaMgr.
     /// </summary>
     [Serializable]
-    public class AgentInfo : IDisposable
+    public partial class AgentInfo
     {
         public delegate void StatusChangedEventHandler(object sender, EventArgs e);
 
@@ -63,30 +63,12 @@ namespace GalraNo.Interfaces.Common
         public string Name { get; private set; }
         public string AgentType { get; private set; }
 
-        /// <summary>The agent's type, as AgentType.</summary>
-        public string Type { get { return AgentType; } }
         public AgentOptions Options { get; private set; }
         public string DSN { get; private set; }
         public string UserID { get; private set; }
         public string Password { get; private set; }
         public object LogWriter { get; private set; }
         public AgentMetrics Metrics { get; private set; }
-
-        /// <summary>Writes a trace entry to the agent's log, where its log writer is a file log.</summary>
-        public void Trace(string message)
-        {
-            GalraNo.Core.Logging.LogWriter writer = LogWriter as GalraNo.Core.Logging.LogWriter;
-            if (writer != null)
-                GalraNo.Core.Logging.Logger.Trace(writer, message);
-        }
-
-        /// <summary>
-        /// Nothing to release: the database clients it makes are the callers' to dispose, and its log writer is
-        /// disposed by whoever made it.
-        /// </summary>
-        public void Dispose()
-        {
-        }
 
         /// <summary>Setting it to another value raises StatusChanged.</summary>
         public bool IsRunning

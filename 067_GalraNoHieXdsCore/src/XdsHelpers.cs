@@ -29,7 +29,7 @@ namespace GalraNo.Hie.Xds.Core
         /// </summary>
         /// <param name="ccdDom"> The ccd dom. </param>
         /// <returns>The format code (string)</returns>
-        public static string GetXdsFormatCodeOfCda(EZDom ccdDom)
+        public static string GetXdsFormatCodeOfCda(this EZDom ccdDom)
         {
             // EDReferral always gets BPPC format code.
             if (ccdDom.GetNode(string.Format("/ClinicalDocument/templateId[@root = '{0}']", XdsIheFormatCodes.IHE_TEMPLATE_ID_EDREFERRAL)) != null)
@@ -81,7 +81,7 @@ namespace GalraNo.Hie.Xds.Core
         /// IHE Format codes
         /// Connect-a-thon formatCodes
         /// </returns>
-        public static string GetXdsFormatCodeCodingSystem(string formatCode)
+        public static string GetXdsFormatCodeCodingSystem(this string formatCode)
         {
             // A null formatCode falls through to default.
             switch (formatCode)

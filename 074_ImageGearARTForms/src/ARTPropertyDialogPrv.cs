@@ -18,91 +18,91 @@ namespace ImageGear.ART.Forms
 		{ 
 			switch( Mark.Type ) 
 			{ 
-				case ImGearARTMarkType.IMG_ART_BUTTON: 
+				case ImGearARTMarkType.BUTTON: 
 					((ImGearARTButton)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_HOT_SPOT: 
+				case ImGearARTMarkType.HOTSPOT: 
 					((ImGearARTHotSpot)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_RECTANGLE : 
+				case ImGearARTMarkType.RECTANGLE : 
 					((ImGearARTRectangle)Mark).Border.Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_FILLED_RECTANGLE : 
+				case ImGearARTMarkType.FILLED_RECTANGLE : 
 					((ImGearARTFilledRectangle)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_HOLLOW_RECTANGLE : 
+				case ImGearARTMarkType.HOLLOW_RECTANGLE : 
 					((ImGearARTHollowRectangle)Mark).BorderColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_HIGHLIGHTER : 
+				case ImGearARTMarkType.HIGHLIGHTER : 
 					((ImGearARTHighlighter)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_REDACTION : 
+				case ImGearARTMarkType.REDACTION : 
 					((ImGearARTRedaction)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_ELLIPSE : 
+				case ImGearARTMarkType.ELLIPSE : 
 					((ImGearARTEllipse)Mark).Border.Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_FILLED_ELLIPSE : 
+				case ImGearARTMarkType.FILLED_ELLIPSE : 
 					((ImGearARTFilledEllipse)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_HOLLOW_ELLIPSE : 
+				case ImGearARTMarkType.HOLLOW_ELLIPSE : 
 					((ImGearARTHollowEllipse)Mark).BorderColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_LINE : 
+				case ImGearARTMarkType.LINE : 
 					((ImGearARTLine)Mark).Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_ARROW : 
+				case ImGearARTMarkType.ARROW : 
 					((ImGearARTArrow)Mark).Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_POLYLINE : 
+				case ImGearARTMarkType.POLYLINE : 
 					((ImGearARTPolyline)Mark).Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_FREELINE : 
+				case ImGearARTMarkType.FREEHAND_LINE : 
 					((ImGearARTFreeLine)Mark).Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_POLYGON : 
+				case ImGearARTMarkType.POLYGON : 
 					((ImGearARTPolygon)Mark).Border.Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_FILLED_POLYGON : 
+				case ImGearARTMarkType.FILLED_POLYGON : 
 					((ImGearARTFilledPolygon)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_HOLLOW_POLYGON : 
+				case ImGearARTMarkType.HOLLOW_POLYGON : 
 					((ImGearARTHollowPolygon)Mark).BorderColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_TEXT : 
+				case ImGearARTMarkType.TEXT : 
 					((ImGearARTText)Mark).Border.Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_TEXTCALLOUT: 
+				case ImGearARTMarkType.CALLOUT: 
 					((ImGearARTTextCallout)Mark).TextColor = new ImGearRGBQuad(Color.R, Color.G, Color.B); 
 					break;
-				case ImGearARTMarkType.IMG_ART_NOTE : 
+				case ImGearARTMarkType.ATTACH_A_NOTE : 
 					((ImGearARTNote)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_TEXTFROMFILE : 
+				case ImGearARTMarkType.TEXT_FROM_FILE : 
 					((ImGearARTTextFromFile)Mark).TextColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_TEXTSTAMP : 
+				case ImGearARTMarkType.TEXT_STAMP : 
 					((ImGearARTTextStamp)Mark).TextColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_TYPEDTEXT : 
+				case ImGearARTMarkType.TYPED_TEXT : 
 					((ImGearARTTypedText)Mark).TextColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break;
-				case ImGearARTMarkType.IMG_ART_PINUPTEXT: 
+				case ImGearARTMarkType.PIN_UP_TEXT: 
 					((ImGearARTPinUpText)Mark).TextColor = new ImGearRGBQuad(Color.R, Color.G, Color.B); 
 					break;
-				case ImGearARTMarkType.IMG_ART_RULER : 
+				case ImGearARTMarkType.RULER : 
 					((ImGearARTRuler)Mark).Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_PROTRACTOR : 
+				case ImGearARTMarkType.PROTRACTOR : 
 					((ImGearARTProtractor)Mark).Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_RICH_TEXT : 
+				case ImGearARTMarkType.RICH_TEXT : 
 					((ImGearARTRichText)Mark).Border.Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_POINT : 
+				case ImGearARTMarkType.POINT : 
 					((ImGearARTPoint)Mark).Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_CURVE : 
+				case ImGearARTMarkType.CURVE : 
 					((ImGearARTCurve)Mark).Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
 			} 
@@ -116,46 +116,46 @@ namespace ImageGear.ART.Forms
 		{ 
 			switch( Mark.Type ) 
 			{ 
-				case ImGearARTMarkType.IMG_ART_BUTTON: 
+				case ImGearARTMarkType.BUTTON: 
 					((ImGearARTButton)Mark).TextColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_RECTANGLE : 
+				case ImGearARTMarkType.RECTANGLE : 
 					((ImGearARTRectangle)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_ELLIPSE : 
+				case ImGearARTMarkType.ELLIPSE : 
 					((ImGearARTEllipse)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_LINE : 
+				case ImGearARTMarkType.LINE : 
 					((ImGearARTLine)Mark).HeadFillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_POLYLINE : 
+				case ImGearARTMarkType.POLYLINE : 
 					((ImGearARTPolyline)Mark).HeadFillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_POLYGON : 
+				case ImGearARTMarkType.POLYGON : 
 					((ImGearARTPolygon)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_TEXT :
+				case ImGearARTMarkType.TEXT :
 					((ImGearARTText)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_NOTE : 
+				case ImGearARTMarkType.ATTACH_A_NOTE : 
 					((ImGearARTNote)Mark).TextColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_PINUPTEXT: 
+				case ImGearARTMarkType.PIN_UP_TEXT: 
 					((ImGearARTPinUpText)Mark).PinColor = new ImGearRGBQuad(Color.R, Color.G, Color.B); 
 					break;
-				case ImGearARTMarkType.IMG_ART_RICH_TEXT : 
+				case ImGearARTMarkType.RICH_TEXT : 
 					((ImGearARTRichText)Mark).FillColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
 				// These types have no secondary colour and are accepted without change.
-				case ImGearARTMarkType.IMG_ART_HIGHLIGHTER : 
-				case ImGearARTMarkType.IMG_ART_HOLLOW_RECTANGLE : 
-				case ImGearARTMarkType.IMG_ART_FILLED_RECTANGLE : 
-				case ImGearARTMarkType.IMG_ART_FILLED_ELLIPSE : 
-				case ImGearARTMarkType.IMG_ART_HOLLOW_ELLIPSE : 
-				case ImGearARTMarkType.IMG_ART_ARROW : 
-				case ImGearARTMarkType.IMG_ART_FREELINE : 
-				case ImGearARTMarkType.IMG_ART_FILLED_POLYGON : 
-				case ImGearARTMarkType.IMG_ART_HOLLOW_POLYGON : 
+				case ImGearARTMarkType.HIGHLIGHTER : 
+				case ImGearARTMarkType.HOLLOW_RECTANGLE : 
+				case ImGearARTMarkType.FILLED_RECTANGLE : 
+				case ImGearARTMarkType.FILLED_ELLIPSE : 
+				case ImGearARTMarkType.HOLLOW_ELLIPSE : 
+				case ImGearARTMarkType.ARROW : 
+				case ImGearARTMarkType.FREEHAND_LINE : 
+				case ImGearARTMarkType.FILLED_POLYGON : 
+				case ImGearARTMarkType.HOLLOW_POLYGON : 
 					break; 
 			} 
 		}
@@ -166,7 +166,7 @@ namespace ImageGear.ART.Forms
 		{ 
 			switch( Mark.Type ) 
 			{ 
-				case ImGearARTMarkType.IMG_ART_TEXT: 
+				case ImGearARTMarkType.TEXT: 
 					((ImGearARTText)Mark).TextColor = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
 			} 
@@ -178,7 +178,7 @@ namespace ImageGear.ART.Forms
 		{ 
 			switch( Mark.Type ) 
 			{ 
-				case ImGearARTMarkType.IMG_ART_TEXT: 
+				case ImGearARTMarkType.TEXT: 
 					((ImGearARTText)Mark).Pin.Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
 			} 
@@ -191,10 +191,10 @@ namespace ImageGear.ART.Forms
 		{ 
 			switch( Mark.Type ) 
 			{ 
-				case ImGearARTMarkType.IMG_ART_TEXT: 
+				case ImGearARTMarkType.TEXT: 
 					((ImGearARTText)Mark).Callout.Line.Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_TEXTCALLOUT: 
+				case ImGearARTMarkType.CALLOUT: 
 					((ImGearARTTextCallout)Mark).Callout.Line.Color = new ImGearRGBQuad( Color.R, Color.G, Color.B ); 
 					break; 
 			} 
@@ -208,67 +208,67 @@ namespace ImageGear.ART.Forms
 		{ 
 			switch( Mark.Type ) 
 			{ 
-				case ImGearARTMarkType.IMG_ART_BUTTON: 
+				case ImGearARTMarkType.BUTTON: 
 					((ImGearARTButton)Mark).Opacity = Opacity;
 					break; 
-				case ImGearARTMarkType.IMG_ART_HOT_SPOT: 
+				case ImGearARTMarkType.HOTSPOT: 
 					((ImGearARTHotSpot)Mark).Opacity = Opacity;
 					break; 
-				case ImGearARTMarkType.IMG_ART_RECTANGLE : 
+				case ImGearARTMarkType.RECTANGLE : 
 					((ImGearARTRectangle)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_FILLED_RECTANGLE : 
+				case ImGearARTMarkType.FILLED_RECTANGLE : 
 					((ImGearARTFilledRectangle)Mark).Highlight = (Opacity == 0); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_HOLLOW_RECTANGLE : 
+				case ImGearARTMarkType.HOLLOW_RECTANGLE : 
 					((ImGearARTHollowRectangle)Mark).Highlight = (Opacity == 0); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_ELLIPSE : 
+				case ImGearARTMarkType.ELLIPSE : 
 					((ImGearARTEllipse)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_FILLED_ELLIPSE : 
+				case ImGearARTMarkType.FILLED_ELLIPSE : 
 					((ImGearARTFilledEllipse)Mark).Highlight = (Opacity == 0); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_HOLLOW_ELLIPSE : 
+				case ImGearARTMarkType.HOLLOW_ELLIPSE : 
 					((ImGearARTHollowEllipse)Mark).Highlight = (Opacity == 0); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_LINE : 
+				case ImGearARTMarkType.LINE : 
 					((ImGearARTLine)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_ARROW : 
+				case ImGearARTMarkType.ARROW : 
 					((ImGearARTArrow)Mark).Highlight = (Opacity == 0); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_POLYLINE : 
+				case ImGearARTMarkType.POLYLINE : 
 					((ImGearARTPolyline)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_FREELINE : 
+				case ImGearARTMarkType.FREEHAND_LINE : 
 					((ImGearARTFreeLine)Mark).Highlight = (Opacity == 0); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_POLYGON : 
+				case ImGearARTMarkType.POLYGON : 
 					((ImGearARTPolygon)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_FILLED_POLYGON : 
+				case ImGearARTMarkType.FILLED_POLYGON : 
 					((ImGearARTFilledPolygon)Mark).Highlight = (Opacity == 0); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_HOLLOW_POLYGON : 
+				case ImGearARTMarkType.HOLLOW_POLYGON : 
 					((ImGearARTHollowPolygon)Mark).Highlight = (Opacity == 0); 
 					break; 
-				case ImGearARTMarkType.IMG_ART_TEXT : 
+				case ImGearARTMarkType.TEXT : 
 					((ImGearARTText)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_RULER : 
+				case ImGearARTMarkType.RULER : 
 					((ImGearARTRuler)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_PROTRACTOR : 
+				case ImGearARTMarkType.PROTRACTOR : 
 					((ImGearARTProtractor)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_RICH_TEXT : 
+				case ImGearARTMarkType.RICH_TEXT : 
 					((ImGearARTRichText)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_POINT : 
+				case ImGearARTMarkType.POINT : 
 					((ImGearARTPoint)Mark).Opacity = Opacity; 
 					break; 
-				case ImGearARTMarkType.IMG_ART_CURVE : 
+				case ImGearARTMarkType.CURVE : 
 					((ImGearARTCurve)Mark).Opacity = Opacity; 
 					break; 
 			} 

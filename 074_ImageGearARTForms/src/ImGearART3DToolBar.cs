@@ -71,7 +71,7 @@ namespace ImageGear.ART.Forms
 
 			// Read after InitViewsCombo, so this reflects view 0 whenever any views exist.
 			ImGearVectorView view = vector_data.GetView(vector_data.ActiveViewIndex);
-			chkDoubleSidedRendering.Checked = (view.CullFace == ImGearVectCullFace.IMG_VECT_CULL_NONE);
+			chkDoubleSidedRendering.Checked = (view.CullFace == ImGearVectCullFace.NONE);
 			// Hooked only after setting Checked, so the initial state does not toggle CullFace.
 			chkDoubleSidedRendering.CheckedChanged += new System.EventHandler(this.chkDoubleSidedRendering_CheckedChanged);		
 			ttToolTip.SetToolTip(this.chkDoubleSidedRendering, "Double-sided rendering");
@@ -434,12 +434,12 @@ namespace ImageGear.ART.Forms
 			// checkbox still flips.
 			switch( view.CullFace )
 			{
-				case ImGearVectCullFace.IMG_VECT_CULL_NONE:
-					view.CullFace = ImGearVectCullFace.IMG_VECT_CULL_BACK;
+				case ImGearVectCullFace.NONE:
+					view.CullFace = ImGearVectCullFace.BACK;
 					break;
 
-				case ImGearVectCullFace.IMG_VECT_CULL_BACK:
-					view.CullFace = ImGearVectCullFace.IMG_VECT_CULL_NONE;
+				case ImGearVectCullFace.BACK:
+					view.CullFace = ImGearVectCullFace.NONE;
 					break;
 			}
 

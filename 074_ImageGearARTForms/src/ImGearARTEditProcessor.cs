@@ -876,9 +876,9 @@ namespace ImageGear.ART.Forms
 
                     if (ToolBar != null)
                     {
-                        if (ToolBar.Button != ImGearARTMarkType.NONE)
+                        if (ToolBar.Button != ImGearARTMarkType.SELECT)
                         {
-                            ToolBar.Button = ImGearARTMarkType.NONE;
+                            ToolBar.Button = ImGearARTMarkType.SELECT;
                             // Focus goes back to the select button when a tool was active, and
                             // then to the view so it keeps receiving keys and the mouse wheel.
                             ToolBar.btnSelect.Focus();
@@ -915,8 +915,8 @@ namespace ImageGear.ART.Forms
                         // for them.
                         case ImGearARTMarkType.BUTTON:
                         case ImGearARTMarkType.IMAGE:
-                        case ImGearARTMarkType.IMAGE_EMB:
-                        case ImGearARTMarkType.IMAGE_REF:
+                        case ImGearARTMarkType.IMAGE_EMBEDDED:
+                        case ImGearARTMarkType.IMAGE_REFERENCE:
                         case ImGearARTMarkType.ENCRYPTION:
                         case ImGearARTMarkType.HOTSPOT:
                         case ImGearARTMarkType.RECTANGLE:
@@ -960,7 +960,7 @@ namespace ImageGear.ART.Forms
                         case ImGearARTMarkType.POLYLINE:
                             m_CurrentAction = new ImageGear.Windows.Forms.ImGearPageView.AfterDraw(DrawPolyline);
                             break;
-                        case ImGearARTMarkType.FREELINE:
+                        case ImGearARTMarkType.FREEHAND_LINE:
                             m_CurrentAction = new ImageGear.Windows.Forms.ImGearPageView.AfterDraw(DrawPolyline);
                             break;
                         case ImGearARTMarkType.FILLED_POLYGON:
@@ -978,10 +978,10 @@ namespace ImageGear.ART.Forms
                         case ImGearARTMarkType.TEXT:
                             m_CurrentAction = new ImageGear.Windows.Forms.ImGearPageView.AfterDraw(DrawText);
                             break;
-                        case ImGearARTMarkType.TEXT_CALLOUT:
+                        case ImGearARTMarkType.CALLOUT:
                             m_CurrentAction = new ImageGear.Windows.Forms.ImGearPageView.AfterDraw(DrawHollowText);
                             break;
-                        case ImGearARTMarkType.NOTE:
+                        case ImGearARTMarkType.ATTACH_A_NOTE:
                             m_CurrentAction = new ImageGear.Windows.Forms.ImGearPageView.AfterDraw(DrawText);
                             break;
                         case ImGearARTMarkType.TEXT_FROM_FILE:
@@ -1065,7 +1065,7 @@ namespace ImageGear.ART.Forms
                     }
                     break;
 
-                case ImGearARTMarkType.IMAGE_EMB:
+                case ImGearARTMarkType.IMAGE_EMBEDDED:
                     {
                         ImGearARTImageEmb Image = (ImGearARTImageEmb)CurMark;
                         Image.X = Bounds.Left;
@@ -1075,7 +1075,7 @@ namespace ImageGear.ART.Forms
                     }
                     break;
 
-                case ImGearARTMarkType.IMAGE_REF:
+                case ImGearARTMarkType.IMAGE_REFERENCE:
                     {
                         ImGearARTImageRef Image = (ImGearARTImageRef)CurMark;
                         Image.X = Bounds.Left;
@@ -1210,7 +1210,7 @@ namespace ImageGear.ART.Forms
                     }
                     break;
 
-                case ImGearARTMarkType.TEXT_CALLOUT:
+                case ImGearARTMarkType.CALLOUT:
                     {
                         ImGearARTTextCallout Text = (ImGearARTTextCallout)CurMark;
                         if (m_ResizePointIdx == -1)
@@ -1223,7 +1223,7 @@ namespace ImageGear.ART.Forms
                     }
                     break;
 
-                case ImGearARTMarkType.NOTE:
+                case ImGearARTMarkType.ATTACH_A_NOTE:
                     {
                         ImGearARTNote Note = (ImGearARTNote)CurMark;
                         Note.X = Bounds.Left;
@@ -1466,7 +1466,7 @@ namespace ImageGear.ART.Forms
             : base(PageView, Page)
         {
             PageView.AfterDrawEvent += new EventHandler<ImGearAfterDrawEventArgs>(PageView_AfterDrawEvent);
-            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
         }
 
 
@@ -1481,7 +1481,7 @@ namespace ImageGear.ART.Forms
 
             switch (ToolBar.Button)
             {
-                case ImGearARTMarkType.NONE:
+                case ImGearARTMarkType.SELECT:
                     #region determine type
                     {
                         HitTestResult = HitTest(X, Y);
@@ -1506,8 +1506,8 @@ namespace ImageGear.ART.Forms
                                 case ImGearARTMarkType.AUDIO:
                                 case ImGearARTMarkType.BUTTON:
                                 case ImGearARTMarkType.IMAGE:
-                                case ImGearARTMarkType.IMAGE_EMB:
-                                case ImGearARTMarkType.IMAGE_REF:
+                                case ImGearARTMarkType.IMAGE_EMBEDDED:
+                                case ImGearARTMarkType.IMAGE_REFERENCE:
                                 case ImGearARTMarkType.ENCRYPTION:
                                 case ImGearARTMarkType.HOTSPOT:
                                 case ImGearARTMarkType.RECTANGLE:
@@ -1634,7 +1634,7 @@ namespace ImageGear.ART.Forms
                                         }
                                     }
                                     break;
-                                case ImGearARTMarkType.TEXT_CALLOUT:
+                                case ImGearARTMarkType.CALLOUT:
                                     {
                                         ImGearARTTextCallout Text = (ImGearARTTextCallout)Mark;
                                         SetCursorRect(X, Y, Mark.Bounds);
@@ -1648,7 +1648,7 @@ namespace ImageGear.ART.Forms
                                         }
                                     }
                                     break;
-                                case ImGearARTMarkType.NOTE:
+                                case ImGearARTMarkType.ATTACH_A_NOTE:
                                     SetCursorRect(X, Y, Mark.Bounds);
                                     break;
                                 case ImGearARTMarkType.TEXT_FROM_FILE:
@@ -1754,7 +1754,7 @@ namespace ImageGear.ART.Forms
                         case ImGearARTFormsAction.CREATE:
                             // If using the right mouse button to cancel
                             // it should now cancel pasting a mark
-                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
                             m_PageView.Update();
                             break;
                         default:
@@ -1778,7 +1778,7 @@ namespace ImageGear.ART.Forms
                     switch (m_Action)
                     {
                         case ImGearARTFormsAction.NONE:
-                            if (ToolBar.Button == ImGearARTMarkType.NONE)
+                            if (ToolBar.Button == ImGearARTMarkType.SELECT)
                             {
                                 HitTestResult = HitTest(e.X, e.Y);
 
@@ -1812,10 +1812,10 @@ namespace ImageGear.ART.Forms
                                             case ImGearARTMarkType.TEXT:
                                                 ((ImGearARTText)CurMark).BeginEdit(m_PageView, m_PageView.Display);
                                                 break;
-                                            case ImGearARTMarkType.TEXT_CALLOUT:
+                                            case ImGearARTMarkType.CALLOUT:
                                                 ((ImGearARTTextCallout)CurMark).BeginEdit(m_PageView, m_PageView.Display);
                                                 break;
-                                            case ImGearARTMarkType.NOTE:
+                                            case ImGearARTMarkType.ATTACH_A_NOTE:
                                                 ((ImGearARTNote)CurMark).BeginEdit(m_PageView, m_PageView.Display);
                                                 break;
                                             case ImGearARTMarkType.TEXT_FROM_FILE:
@@ -1837,7 +1837,7 @@ namespace ImageGear.ART.Forms
                                     else if (m_PageView.Cursor == Cursors.SizeAll || m_PageView.Cursor == Cursors.Arrow)
                                     {
                                         m_PageView.Cursor = Cursors.SizeAll;
-                                        SetAction(ImGearARTFormsAction.BEGIN_MOVE, ImGearARTMarkType.NONE);
+                                        SetAction(ImGearARTFormsAction.BEGIN_MOVE, ImGearARTMarkType.SELECT);
                                         // The move anchor is the press position. MouseMove
                                         // measures each step from here and then moves the anchor
                                         // forward.
@@ -1845,17 +1845,17 @@ namespace ImageGear.ART.Forms
                                     }
                                     else
                                     {
-                                        SetAction(ImGearARTFormsAction.RESIZE, ImGearARTMarkType.NONE);
+                                        SetAction(ImGearARTFormsAction.RESIZE, ImGearARTMarkType.SELECT);
                                     }
                                 }
                                 else if (!(m_interactionLimiter.IsPointOutOfArea(new Point(e.X, e.Y))))
                                 {
                                     m_ARTPage.SelectMarks(false);
-                                    SetAction(ImGearARTFormsAction.SELECT, ImGearARTMarkType.NONE);
+                                    SetAction(ImGearARTFormsAction.SELECT, ImGearARTMarkType.SELECT);
                                 }
                                 else
                                 {
-                                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
                                 }
                                 m_PageView.Update();
                             }
@@ -1918,7 +1918,7 @@ namespace ImageGear.ART.Forms
 
                                 // MOVE is entered so that the next MouseUp runs the
                                 // move-completion path. That path ends the gesture and sends MOVE.
-                                SetAction(ImGearARTFormsAction.MOVE, ImGearARTMarkType.NONE);
+                                SetAction(ImGearARTFormsAction.MOVE, ImGearARTMarkType.SELECT);
 
                                 m_PageView.Update();
 
@@ -1952,7 +1952,7 @@ namespace ImageGear.ART.Forms
 
                                 // Select it and reset the action
                                 m_ARTPage.MarkSelect(Mark, true);
-                                SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                                SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
                                 m_PageView.Update();
 
                                 // Notify the parent that we have created a mark and
@@ -2021,7 +2021,7 @@ namespace ImageGear.ART.Forms
             {
                 case ImGearARTFormsAction.BEGIN_MOVE:
                     // Change do nothing
-                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
                     m_PageView.Update();
                     break;
 
@@ -2052,7 +2052,7 @@ namespace ImageGear.ART.Forms
                     if (ToolBar.NotifyModifyMark != null && CurMark != null)
                         ToolBar.NotifyModifyMark(m_ARTPage, CurMark, ImGearARTModifyReason.MOVE);
 
-                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
                     m_PageView.Update();
 
@@ -2065,7 +2065,7 @@ namespace ImageGear.ART.Forms
                     if (ToolBar.NotifyModifyMark != null)
                         ToolBar.NotifyModifyMark(m_ARTPage, CurMark, ImGearARTModifyReason.RESIZE);
 
-                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
                     m_PageView.Update();
                     break;
@@ -2121,7 +2121,7 @@ namespace ImageGear.ART.Forms
                                         GetHorizontalOrientation(m_ARTPage.Orientation.Value);
                                 break;
                             }
-                        case ImGearARTMarkType.IMAGE_EMB:
+                        case ImGearARTMarkType.IMAGE_EMBEDDED:
                             {
                                 ImGearRectangle Rect = new ImGearRectangle(Math.Min(ImagePoints[0].X, ImagePoints[1].X),
                                                            Math.Min(ImagePoints[0].Y, ImagePoints[1].Y),
@@ -2155,7 +2155,7 @@ namespace ImageGear.ART.Forms
                                 }
                                 break;
                             }
-                        case ImGearARTMarkType.IMAGE_REF:
+                        case ImGearARTMarkType.IMAGE_REFERENCE:
                             {
                                 ImGearRectangle Rect = new ImGearRectangle(Math.Min(ImagePoints[0].X, ImagePoints[1].X),
                                                                            Math.Min(ImagePoints[0].Y, ImagePoints[1].Y),
@@ -2325,7 +2325,7 @@ namespace ImageGear.ART.Forms
                                 ImageResolution.YNumerator = 300;
                                 ImageResolution.XDenominator =
                                     ImageResolution.YDenominator = 1;
-                                ImageResolution.Units = ImGearResolutionUnits.INCH;
+                                ImageResolution.Units = ImGearResolutionUnits.INCHES;
                             }
 
 
@@ -2344,7 +2344,7 @@ namespace ImageGear.ART.Forms
                                 ImageResolution.XDenominator = 1000 * 1000;
                                 ImageResolution.YNumerator = 300 * 1000 * 1000;
                                 ImageResolution.YDenominator = 1000 * 1000;
-                                ImageResolution.Units = ImGearResolutionUnits.INCH;
+                                ImageResolution.Units = ImGearResolutionUnits.INCHES;
                             }
 
 
@@ -2353,7 +2353,7 @@ namespace ImageGear.ART.Forms
                                 Color, ImageResolution);
                             break;
 
-                        case ImGearARTMarkType.FREELINE:
+                        case ImGearARTMarkType.FREEHAND_LINE:
                             {
                                 Color = new ImGearRGBQuad(0, 255, 255);
 
@@ -2392,7 +2392,7 @@ namespace ImageGear.ART.Forms
 
                                 Mark = new ImGearARTText(Rect, "",
                                                          Black,
-                                                         ImGearARTTextType.STRING,
+                                                         ImGearARTTextType.DIRECT_TEXT,
                                                          -1, // charset
                                                          Color,
                                                          new ImGearARTBorder(White, 1, ImGearARTPenStyle.SOLID), // Border
@@ -2407,7 +2407,7 @@ namespace ImageGear.ART.Forms
                                 break;
                             }
 
-                        case ImGearARTMarkType.TEXT_CALLOUT:
+                        case ImGearARTMarkType.CALLOUT:
                             {
                                 ImGearRectangle Rect = new ImGearRectangle(Math.Min(ImagePoints[0].X, ImagePoints[1].X),
                                                                            Math.Min(ImagePoints[0].Y, ImagePoints[1].Y),
@@ -2424,7 +2424,7 @@ namespace ImageGear.ART.Forms
                                 break;
                             }
 
-                        case ImGearARTMarkType.NOTE:
+                        case ImGearARTMarkType.ATTACH_A_NOTE:
                             {
                                 Color = new ImGearRGBQuad(255, 255, 0);
                                 ImGearRectangle Rect = new ImGearRectangle(Math.Min(ImagePoints[0].X, ImagePoints[1].X),
@@ -2521,7 +2521,7 @@ namespace ImageGear.ART.Forms
                     {
                         case ImGearARTMarkType.ENCRYPTION:
                             ((ImGearARTEncryption)Mark).Encrypt(PageView.Page);
-                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
                             break;
 
                         case ImGearARTMarkType.RICH_TEXT:
@@ -2529,7 +2529,7 @@ namespace ImageGear.ART.Forms
                             m_ARTPage.MarkSelect(Mark, false);
 
                             // action none
-                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
                             // create the toolbar
                             m_RTFToolBar = new ImGearARTRTFToolBar(PageView, (ImGearARTRichText)Mark);
@@ -2546,7 +2546,7 @@ namespace ImageGear.ART.Forms
                             // Deselect the mark
                             m_ARTPage.MarkSelect(Mark, false);
 
-                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
                             ((ImGearARTText)Mark).BeginEdit(m_PageView, m_PageView.Display);
 
@@ -2554,11 +2554,11 @@ namespace ImageGear.ART.Forms
 
                             break;
 
-                        case ImGearARTMarkType.TEXT_CALLOUT:
+                        case ImGearARTMarkType.CALLOUT:
                             // Deselect the mark
                             m_ARTPage.MarkSelect(Mark, false);
 
-                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
                             ((ImGearARTTextCallout)Mark).BeginEdit(m_PageView, m_PageView.Display);
 
@@ -2566,11 +2566,11 @@ namespace ImageGear.ART.Forms
 
                             break;
 
-                        case ImGearARTMarkType.NOTE:
+                        case ImGearARTMarkType.ATTACH_A_NOTE:
                             // Deselect the mark
                             m_ARTPage.MarkSelect(Mark, false);
 
-                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
                             ((ImGearARTNote)Mark).BeginEdit(m_PageView, m_PageView.Display);
 
@@ -2582,7 +2582,7 @@ namespace ImageGear.ART.Forms
                             // Deselect the mark
                             m_ARTPage.MarkSelect(Mark, false);
 
-                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
                             ((ImGearARTTypedText)Mark).BeginEdit(m_PageView, m_PageView.Display);
 
@@ -2591,7 +2591,7 @@ namespace ImageGear.ART.Forms
                             break;
 
                         default:
-                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
                             break;
                     }
@@ -2626,7 +2626,7 @@ namespace ImageGear.ART.Forms
                         }
                     }
 
-                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
                     m_PageView.Update();
 
@@ -2778,7 +2778,7 @@ namespace ImageGear.ART.Forms
                             }
                             break;
 
-                        case ImGearARTMarkType.IMAGE_EMB:
+                        case ImGearARTMarkType.IMAGE_EMBEDDED:
                             {
                                 ImGearARTImageEmb Image = (ImGearARTImageEmb)CurMark;
                                 X = Image.X;
@@ -2793,7 +2793,7 @@ namespace ImageGear.ART.Forms
                             }
                             break;
 
-                        case ImGearARTMarkType.IMAGE_REF:
+                        case ImGearARTMarkType.IMAGE_REFERENCE:
                             {
                                 ImGearARTImageRef Image = (ImGearARTImageRef)CurMark;
                                 X = Image.X;
@@ -3071,7 +3071,7 @@ namespace ImageGear.ART.Forms
                             }
                             break;
 
-                        case ImGearARTMarkType.TEXT_CALLOUT:
+                        case ImGearARTMarkType.CALLOUT:
                             {
                                 ImGearARTTextCallout Text = (ImGearARTTextCallout)CurMark;
                                 if (m_ResizePointIdx == -1)
@@ -3095,7 +3095,7 @@ namespace ImageGear.ART.Forms
                             }
                             break;
 
-                        case ImGearARTMarkType.NOTE:
+                        case ImGearARTMarkType.ATTACH_A_NOTE:
                             {
                                 ImGearARTNote Note = (ImGearARTNote)CurMark;
                                 X = Note.X;
@@ -3184,7 +3184,7 @@ namespace ImageGear.ART.Forms
 
                 // Create a mark
                 case ImGearARTFormsAction.CREATE:
-                    if (ToolBar.Button == ImGearARTMarkType.FREELINE)
+                    if (ToolBar.Button == ImGearARTMarkType.FREEHAND_LINE)
                         m_SelPoints.Add(new Point(e.X, e.Y));
                     break;
 
@@ -3216,7 +3216,7 @@ namespace ImageGear.ART.Forms
 
             bInOnScroll = true;
 
-            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.NONE);
+            SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
 
             bInOnScroll = false;
         }

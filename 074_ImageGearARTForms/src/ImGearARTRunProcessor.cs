@@ -70,11 +70,11 @@ namespace ImageGear.ART.Forms
 			ImGearARTMark Mark = m_ARTPage.MarkGet(Index);
 			switch (Mark.Type)
 			{
-                case ImGearARTMarkType.Audio:
+                case ImGearARTMarkType.AUDIO:
                     ImGearARTAudio audio = (ImGearARTAudio)Mark;
                     Sound.Play(audio.FileName);
 					break;
-                case ImGearARTMarkType.Encryption:
+                case ImGearARTMarkType.ENCRYPTION:
                     InputBox inputBox = new InputBox("Password", "Please enter password to see this part of image.", "", true);
 					if (inputBox.ShowDialog() == DialogResult.OK)
 					{
@@ -95,12 +95,12 @@ namespace ImageGear.ART.Forms
 					m_CurMark = Mark;
 					this.PageView.Update();
 					break;
-                case ImGearARTMarkType.HotSpot:
+                case ImGearARTMarkType.HOTSPOT:
                     if (this.HotSpotAction != null)
                         this.HotSpotAction(Mark as ImGearARTHotSpot);
 					break;
-                case ImGearARTMarkType.Button:
-					((ImGearARTButton)Mark).State = ImGearARTButtonState.Down;
+                case ImGearARTMarkType.BUTTON:
+					((ImGearARTButton)Mark).State = ImGearARTButtonState.PRESSED;
 					m_CurMark = Mark;
 					this.PageView.Update();
 					break;
@@ -179,8 +179,8 @@ namespace ImageGear.ART.Forms
 
 			switch (m_CurMark.Type)
 			{
-                case ImGearARTMarkType.Button:
-					((ImGearARTButton)m_CurMark).State = ImGearARTButtonState.Up;
+                case ImGearARTMarkType.BUTTON:
+					((ImGearARTButton)m_CurMark).State = ImGearARTButtonState.NORMAL;
 					m_PageView.Update();
 					if (this.ButtonAction != null)
                         this.ButtonAction((ImGearARTButton)m_CurMark);

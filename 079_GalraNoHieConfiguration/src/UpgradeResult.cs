@@ -164,3 +164,15 @@ namespace GalraNo.Hie.Configuration
     }
   }
 }
+
+namespace GalraNo.Hie.Configuration
+{
+  /// <summary>An upgrade unit's one activity as the activity list it returns.</summary>
+  public static class UpgradeActivityExtensions
+  {
+    public static System.Collections.Generic.List<UpgradeActivity> AsList(this UpgradeActivity activity)
+    {
+      return new System.Collections.Generic.List<UpgradeActivity> { activity };
+    }
+  }
+}

@@ -1,5 +1,7 @@
 namespace A
 {
+    using App.Metadata;
+    using Codecs;
     using ImageGear.Core;
     using ImageGear.Formats;
     using ImageGear.Formats.DICOM;
@@ -7,7 +9,7 @@ namespace A
     using System.Globalization;
     using System.IO;
 
-    internal partial class EAC : BAB
+    internal partial class EAC : RasterFormatBase
     {
         internal partial class BAC
         {
@@ -115,17 +117,17 @@ namespace A
                         {
                             // The value must fit in the stream before the skip. Otherwise the
                             // probe fails rather than seeking past the end.
-                            if (!this.B.RB(this.B.PB + index.Length))
+                            if (!this.B.CheckLength(this.B.Position + index.Length))
                             {
                                 flag = false;
                                 break;
                             }
-                            this.B.SB((long)index.Length, DZ.Current);
+                            this.B.Seek((long)index.Length, IGSeekOrigin.CURRENT);
                         }
                     }
                     catch (EndOfStreamException exception)
                     {
-                        ImGearWarning.D((ImGearErrorCodes)16, "DICOM: Cannot obtain some metadata");
+                        ImGearWarning.Warning((ImGearErrorCodes)16, "DICOM: Cannot obtain some metadata");
                         if (EAC.YM)
                         {
                             EAC.KMB(exception.Message, "Exception");
@@ -159,9 +161,9 @@ namespace A
             /// </summary>
             private bool DetectExplicitVR()
             {
-                long num2 = this.B.PB;
+                long num2 = this.B.Position;
                 bool ret = BuildPixelDataTree(true, 3, false);
-                this.B.SB(num2, DZ.Begin);
+                this.B.Seek(num2, IGSeekOrigin.BEGIN);
                 return ret;
             }
 
@@ -188,7 +190,7 @@ namespace A
                 // holds group 2 elements only.
                 for (int i = 0; (i < 10) && !endOfItems; i++)
                 {
-                    num4 = this.B.PB;
+                    num4 = this.B.Position;
                     index.CD(flag);
                     endOfItems = (index.Status == TYB.C) || (index.Status == TYB.A);
                     if (!endOfItems)
@@ -199,16 +201,16 @@ namespace A
                             // Seeks back by the bytes just consumed, so a non-group-2 element is
                             // read again by the data set parser. Example: start at 132, CD moves
                             // to 144, so it seeks back 12.
-                            this.B.SB(-(this.B.PB - num4), DZ.Current);
+                            this.B.Seek(-(this.B.Position - num4), IGSeekOrigin.CURRENT);
                         }
                         if (index.Tag == ImGearDICOMTagsIDs.FileMetaInformationGroupLength)
                         {
                             hdr = true;
                             // The group length counts bytes after its own element, so num2 records
-                            // the position right after it. The loop ends when PB - num2 equals num
+                            // the position right after it. The loop ends when Position - num2 equals num
                             // exactly; an overshoot keeps reading until one of the other exits.
                             num = Convert.ToInt32(index.Value);
-                            num2 = this.B.PB;
+                            num2 = this.B.Position;
                         }
                         else if (index.Tag == ImGearDICOMTagsIDs.TransferSyntaxUID)
                         {
@@ -228,7 +230,7 @@ namespace A
                     if (!endOfItems)
                     {
                         GetPixelDataTreeItem(tree2, index);
-                        if (hdr && ((this.B.PB - num2) == num))
+                        if (hdr && ((this.B.Position - num2) == num))
                         {
                             break;
                         }
@@ -542,11 +544,11 @@ namespace A
                 else
                 {
                     // Positions are cast to uint, so offsets above 4 GB would wrap.
-                    uint position = (uint)this.B.PB;
+                    uint position = (uint)this.B.Position;
                     uint tagLength = ut.Length;
                     // In the defined-length branch, a nested Item tag is stored as a plain element
                     // rather than read as an item.
-                    while ((tagLength > (this.B.PB - position)) && (ut.Status == TYB.B))
+                    while ((tagLength > (this.B.Position - position)) && (ut.Status == TYB.B))
                     {
                         ut.CD(flag);
                         if ((ut.Status != TYB.C) && (ut.Status != default(TYB)))
@@ -601,9 +603,9 @@ namespace A
                 }
                 else
                 {
-                    uint position = (uint)this.B.PB;
+                    uint position = (uint)this.B.Position;
                     uint tagLength = ut.Length;
-                    while ((tagLength > (this.B.PB - position)) && (ut.Status == TYB.B))
+                    while ((tagLength > (this.B.Position - position)) && (ut.Status == TYB.B))
                     {
                         ut.CD(flag);
                         if ((ut.Status != TYB.C) && (ut.Status != default(TYB)))
@@ -636,7 +638,7 @@ namespace A
             private ImGearMetadataTree LoadDataSetTree(LZB.KZB inf)
             {
                 bool flag = C.J;
-                this.B.FC = C.I;
+                this.B.ByteOrder = C.I;
                 ImGearMetadataTree node = new ImGearMetadataTree(ImGearMetadataFormats.DICOM, DataSetNodeId);
                 AAC index = new AAC(this.B, D, inf.MC, inf.EC);
                 while (index.Status == TYB.B)
@@ -687,7 +689,7 @@ namespace A
                 }
                 if (flag2 || flag3)
                 {
-                    this.B.SB(0L, DZ.Begin);
+                    this.B.Seek(0L, IGSeekOrigin.BEGIN);
                     this.A = new ImGearMetadataTree(ImGearMetadataFormats.DICOM, RootNodeId);
                     if (flag3)
                     {
@@ -698,9 +700,9 @@ namespace A
                             this.A.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.DICOM, PreambleNodeId, preamble, MM, true));
                             // This skips the 128-byte preamble and the 4-byte marker after it, so
                             // reading starts at offset 132.
-                            this.B.SB(128L, DZ.Begin);
-                            this.B.SB(4L, DZ.Current);
-                            this.B.FC = UL.LittleEndian;
+                            this.B.Seek(128L, IGSeekOrigin.BEGIN);
+                            this.B.Seek(4L, IGSeekOrigin.CURRENT);
+                            this.B.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
                             ImGearMetadataTree fileMetaInfo = LoadFileMetaInfo();
                             this.A.Children.Add(fileMetaInfo);
                         }
@@ -728,11 +730,11 @@ namespace A
             internal partial class AAC
             {
                 private ImGearDICOMTagsIDs tag;
-                private KF stream;
+                private EndianStream stream;
                 private ushort group;
                 private ushort element;
                 private ImGearDICOMMetadataDictRecord dictRecord;
-                private DZB vrInfo;
+                private ValueRepresentationInfo vrInfo;
                 private uint length;
                 private object currentValue;
                 private int valueCount;
@@ -751,12 +753,12 @@ namespace A
                 private ImGearDICOMValueRepresentations previousVR;
                 private YZB readers;
 
-                public AAC(KF stream, EAC.TZB imageInfo)
+                public AAC(EndianStream stream, EAC.TZB imageInfo)
                 {
                     Initialize(stream, imageInfo, false, false);
                 }
 
-                public AAC(KF stream, EAC.TZB imageInfo, bool extraOption, bool mergeRepeated)
+                public AAC(EndianStream stream, EAC.TZB imageInfo, bool extraOption, bool mergeRepeated)
                 {
                     Initialize(stream, imageInfo, extraOption, mergeRepeated);
                 }
@@ -855,7 +857,7 @@ namespace A
                 /// </summary>
                 private void CheckLength()
                 {
-                    if ((length > int.MaxValue) || !stream.RB(stream.PB + length))
+                    if ((length > int.MaxValue) || !stream.CheckLength(stream.Position + length))
                     {
                         throw new EndOfStreamException();
                     }
@@ -866,7 +868,7 @@ namespace A
                     CheckLength();
                     valueCount = (int)length;
                     buffer.C = valueCount;
-                    stream.VB(buffer.D, 0, valueCount);
+                    stream.Read(buffer.D, 0, valueCount);
                     if (split)
                     {
                         valueCount = CountValues(buffer.D, valueCount);
@@ -913,7 +915,7 @@ namespace A
                 {
                     CheckLength();
                     valueCount = (int)length;
-                    byte[] bytes = stream.PC(valueCount);
+                    byte[] bytes = stream.ReadBytes(valueCount);
                     currentValue = bytes;
                 }
 
@@ -1044,17 +1046,17 @@ namespace A
                     valueCount = (int)(length / 4u);
                     if (valueCount == 1)
                     {
-                        float single = (float)stream.NC();
+                        float single = (float)stream.ReadSingle();
                         currentValue = single;
                         return;
                     }
                     currentValue = Array.CreateInstance(typeof(float), valueCount);
                     buffer.C = valueCount * 4;
-                    stream.VB(buffer.D, 0, buffer.C);
+                    stream.Read(buffer.D, 0, buffer.C);
                     float[] values = (float[])currentValue;
                     for (int i = 0; i < valueCount; i++)
                     {
-                        values[i] = WL.M(buffer.D, i * 4);
+                        values[i] = ByteConverter.ReadSingle(buffer.D, i * 4);
                     }
                 }
 
@@ -1064,17 +1066,17 @@ namespace A
                     valueCount = (int)(length / 8u);
                     if (valueCount == 1)
                     {
-                        double single = stream.OC();
+                        double single = stream.ReadDouble();
                         currentValue = single;
                         return;
                     }
                     currentValue = Array.CreateInstance(typeof(double), valueCount);
                     buffer.C = valueCount * 8;
-                    stream.VB(buffer.D, 0, buffer.C);
+                    stream.Read(buffer.D, 0, buffer.C);
                     double[] values = (double[])currentValue;
                     for (int i = 0; i < valueCount; i++)
                     {
-                        values[i] = WL.N(buffer.D, i * 8);
+                        values[i] = ByteConverter.ReadDouble(buffer.D, i * 8);
                     }
                 }
 
@@ -1175,17 +1177,17 @@ namespace A
                     valueCount = (int)(length / 4u);
                     if (valueCount == 1)
                     {
-                        int single = stream.JC();
+                        int single = stream.ReadInt32();
                         currentValue = single;
                         return;
                     }
                     currentValue = Array.CreateInstance(typeof(int), valueCount);
                     buffer.C = valueCount * 4;
-                    stream.VB(buffer.D, 0, buffer.C);
+                    stream.Read(buffer.D, 0, buffer.C);
                     int[] values = (int[])currentValue;
                     for (int i = 0; i < valueCount; i++)
                     {
-                        values[i] = WL.G(buffer.D, i * 4, stream.FC);
+                        values[i] = ByteConverter.ReadInt32(buffer.D, i * 4, stream.ByteOrder);
                     }
                 }
 
@@ -1200,17 +1202,17 @@ namespace A
                     valueCount = (int)(length / 2u);
                     if (valueCount == 1)
                     {
-                        short single = stream.HC();
+                        short single = stream.ReadInt16();
                         currentValue = single;
                         return;
                     }
                     currentValue = Array.CreateInstance(typeof(short), valueCount);
                     buffer.C = valueCount * 2;
-                    stream.VB(buffer.D, 0, buffer.C);
+                    stream.Read(buffer.D, 0, buffer.C);
                     short[] values = (short[])currentValue;
                     for (int i = 0; i < valueCount; i++)
                     {
-                        values[i] = WL.C(buffer.D, i * 2, stream.FC);
+                        values[i] = ByteConverter.ReadInt16(buffer.D, i * 2, stream.ByteOrder);
                     }
                 }
 
@@ -1235,17 +1237,17 @@ namespace A
                     valueCount = (int)(length / 4u);
                     if (valueCount == 1)
                     {
-                        uint single = (uint)stream.JC();
+                        uint single = (uint)stream.ReadInt32();
                         currentValue = single;
                         return;
                     }
                     currentValue = Array.CreateInstance(typeof(uint), valueCount);
                     buffer.C = valueCount * 4;
-                    stream.VB(buffer.D, 0, buffer.C);
+                    stream.Read(buffer.D, 0, buffer.C);
                     uint[] values = (uint[])currentValue;
                     for (int i = 0; i < valueCount; i++)
                     {
-                        values[i] = (uint)WL.G(buffer.D, i * 4, stream.FC);
+                        values[i] = (uint)ByteConverter.ReadInt32(buffer.D, i * 4, stream.ByteOrder);
                     }
                 }
 
@@ -1255,17 +1257,17 @@ namespace A
                     valueCount = (int)(length / 2u);
                     if (valueCount == 1)
                     {
-                        ushort single = (ushort)stream.HC();
+                        ushort single = (ushort)stream.ReadInt16();
                         currentValue = single;
                         return;
                     }
                     currentValue = Array.CreateInstance(typeof(ushort), valueCount);
                     buffer.C = valueCount * 2;
-                    stream.VB(buffer.D, 0, buffer.C);
+                    stream.Read(buffer.D, 0, buffer.C);
                     ushort[] values = (ushort[])currentValue;
                     for (int i = 0; i < valueCount; i++)
                     {
-                        values[i] = (ushort)WL.C(buffer.D, i * 2, stream.FC);
+                        values[i] = (ushort)ByteConverter.ReadInt16(buffer.D, i * 2, stream.ByteOrder);
                     }
                 }
 
@@ -1303,8 +1305,8 @@ namespace A
 
                 public ImGearDICOMValueRepresentations VR
                 {
-                    get { return vrInfo.F; }
-                    set { vrInfo.F = value; }
+                    get { return vrInfo.Representation; }
+                    set { vrInfo.Representation = value; }
                 }
 
                 public ImGearDICOMValueRepresentations PreviousVR
@@ -1342,7 +1344,7 @@ namespace A
                     get { return element; }
                 }
 
-                internal void Initialize(KF stream, EAC.TZB imageInfo, bool extraOption, bool mergeRepeated)
+                internal void Initialize(EndianStream stream, EAC.TZB imageInfo, bool extraOption, bool mergeRepeated)
                 {
                     this.stream = stream;
                     this.element = 0;
@@ -1373,35 +1375,35 @@ namespace A
                 public void ReadTagNumber()
                 {
                     Reset();
-                    if (stream.RB(stream.PB + 4L))
+                    if (stream.CheckLength(stream.Position + 4L))
                     {
                         if (EAC.YM)
                         {
-                            EAC.LMB(Convert.ToString(stream.PB, 10));
-                            EAC.LMB(YAC.B(40477));
+                            EAC.LMB(Convert.ToString(stream.Position, 10));
+                            EAC.LMB(StringResources.Get(40477));
                         }
-                        stream.VB(buffer.D, 0, 4);
-                        group = (ushort)WL.C(buffer.D, 0, stream.FC);
-                        element = (ushort)WL.C(buffer.D, 2, stream.FC);
+                        stream.Read(buffer.D, 0, 4);
+                        group = (ushort)ByteConverter.ReadInt16(buffer.D, 0, stream.ByteOrder);
+                        element = (ushort)ByteConverter.ReadInt16(buffer.D, 2, stream.ByteOrder);
                         tag = (ImGearDICOMTagsIDs)(group << 16 | element);
                         IImGearMetadataDictRecord record = ImGearMetadataDictionary.LookUp(ImGearMetadataFormats.DICOM, (int)tag);
                         if (record is ImGearDICOMMetadataDictRecord)
                         {
                             dictRecord = (ImGearDICOMMetadataDictRecord)record;
-                            vrInfo = CZB.D(dictRecord.ValueRepresentation);
+                            vrInfo = ValueRepresentationTable.Find(dictRecord.ValueRepresentation);
                         }
                         else
                         {
-                            dictRecord = new ImGearDICOMMetadataDictRecord(8, YAC.B(214), ImGearDICOMValueRepresentations.Unknown, 1);
-                            vrInfo = CZB.C;
+                            dictRecord = new ImGearDICOMMetadataDictRecord(8, StringResources.Get(214), ImGearDICOMValueRepresentations.Unknown, 1);
+                            vrInfo = ValueRepresentationTable.Default;
                         }
                         if (EAC.YM)
                         {
-                            EAC.LMB(YAC.B(40480));
+                            EAC.LMB(StringResources.Get(40480));
                             EAC.LMB(Convert.ToString((int)tag, 16));
-                            EAC.LMB(YAC.B(40477));
+                            EAC.LMB(StringResources.Get(40477));
                             EAC.LMB(tag.ToString());
-                            EAC.LMB(YAC.B(40477));
+                            EAC.LMB(StringResources.Get(40477));
                         }
                     }
                     else

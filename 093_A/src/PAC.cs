@@ -1,4 +1,6 @@
 using System;
+using App.Metadata;
+using Codecs;
 using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Formats.DICOM;
@@ -8,7 +10,7 @@ namespace A
 {
 	#region CLASS: Waveform file parser
 
-	internal class PAC : XZ
+	internal class PAC : ImageFormatBase
 	{
 		protected const int	MM = 128;
 		protected const int NM = 4;
@@ -35,30 +37,30 @@ namespace A
 		//CONTROL PARAMETERS  MANIPULATOR
 		private void _InitializeLists()
 		{
-			G.B(new ImGearControlParameter(YAC.B(44064), 512));
-			G.B(new ImGearControlParameter(YAC.B(44075), ""));
-			G.B(new ImGearControlParameter(YAC.B(44092), false));
-			G.B(new ImGearControlParameter(YAC.B(44113), 0));
-			G.B(new ImGearControlParameter(YAC.B(44132), ""));
+			internalFormatParameters.Add(new ImGearControlParameter(StringResources.Get(44064), 512));
+			internalFormatParameters.Add(new ImGearControlParameter(StringResources.Get(44075), ""));
+			internalFormatParameters.Add(new ImGearControlParameter(StringResources.Get(44092), false));
+			internalFormatParameters.Add(new ImGearControlParameter(StringResources.Get(44113), 0));
+			internalFormatParameters.Add(new ImGearControlParameter(StringResources.Get(44132), ""));
 			return;
 		}
 		//Init Load Options
-		public override TZ HO()
+		public override FormatOptions GetOptions()
 		{
 			MAC options = new MAC();
 
 			// The casts must match the types registered in _InitializeLists: int, bool, string,
 			// int, string.
-			options.OC	= (int)G.GetByName(YAC.B(44064)).Value;
-			options.PC	= (bool)G.GetByName(YAC.B(44092)).Value;
-			options.RC	= (string)G.GetByName(YAC.B(44075)).Value;
-			options.QC	= (int)G.GetByName(YAC.B(44113)).Value;
-			options.SC	= (string)G.GetByName(YAC.B(44132)).Value;
+			options.OC	= (int)internalFormatParameters.GetByName(StringResources.Get(44064)).Value;
+			options.PC	= (bool)internalFormatParameters.GetByName(StringResources.Get(44092)).Value;
+			options.RC	= (string)internalFormatParameters.GetByName(StringResources.Get(44075)).Value;
+			options.QC	= (int)internalFormatParameters.GetByName(StringResources.Get(44113)).Value;
+			options.SC	= (string)internalFormatParameters.GetByName(StringResources.Get(44132)).Value;
 
 			return options;
 		}
 		//NUMBER OF PAGES
-		public override int ON(KF stream, TZ options)
+		public override int GetPageCount(EndianStream stream, FormatOptions options)
         {
 			// This format always reports a single page.
 			return	1;
@@ -67,17 +69,17 @@ namespace A
 		//	.convert page.
 		//
 		//LOAD PAGE
-		public override ImGearPage CO(KF stream, int pageIndex, CN loadContext, TZ options)
+		public override ImGearPage ReadPage(EndianStream stream, int pageIndex, IGFormatCommands loadContext, FormatOptions options)
         {
 			try
 			{
 				this.vectorPage	= BuildWaveformPage(stream, pageIndex, loadContext, options);
 
-				// The dataset's metadata tree is moved onto the vector page. K is called on it
+				// The dataset's metadata tree is moved onto the vector page. ClearParent is called on it
 				// first, before it is attached.
 				ImGearMetadataTree metadataTree = (ImGearMetadataTree)datasetPage.Metadata.Child;
 
-				metadataTree.K();
+				metadataTree.ClearParent();
 
 				this.vectorPage.Metadata.Child = metadataTree;
 
@@ -89,30 +91,30 @@ namespace A
 			}
 		}
 		//LOAD PAGE (for view)
-		public override ImGearRasterPage DO(KF stream , int pageIndex, CN loadContext, TZ options)
+		public override ImGearRasterPage ReadThumbnail(EndianStream stream , int pageIndex, IGFormatCommands loadContext, FormatOptions options)
         {
 			return null;
 		}
 		//LOAD DOCUMENT
-		public override ImGearDocument EO(KF stream , int firstPage, int pageCount , CN loadContext, TZ options)
+		public override ImGearDocument ReadDocument(EndianStream stream , int firstPage, int pageCount , IGFormatCommands loadContext, FormatOptions options)
         {
 			return null;
 		}
 		//SAVE PAGE
-		public override bool UN(ImGearPage page, ImGearCompressions compression, 
+		public override bool CanWrite(ImGearPage page, ImGearCompressions compression, 
 			ImGearSaveOptions saveOptions)
         {
 			return false;
 		}
-		public override void FO(ImGearPage page, KF stream, int pageIndex,
+		public override void WriteStdPage(ImGearPage page, EndianStream stream, int pageIndex,
 			ImGearCompressions compression, ImGearSavingModes savingMode, ImGearSaveOptions saveOptions, 
-			TZ options)
+			FormatOptions options)
 		{
 			return;
 		}
-		public override void GO(ImGearDocument document, KF stream, int pageIndex,
+		public override void WriteDocument(ImGearDocument document, EndianStream stream, int pageIndex,
 			ImGearCompressions compression, ImGearSavingModes savingMode, ImGearSaveOptions saveOptions, 
-			TZ options)
+			FormatOptions options)
 		{
 			return;
 		}
@@ -129,7 +131,7 @@ namespace A
 			double x1, double y1, double x2, double y2, ImGearVectorColorEx color)
 		{
 			ImGearVectorEntityEasyline line = (ImGearVectorEntityEasyline)
-				page.VectorData.CreateEntity(ImGearVectEntities.Easyline);
+				page.VectorData.CreateEntity(ImGearVectEntities.EASYLINE);
 			ImGearVectorPoint3D point = new ImGearVectorPoint3D();
 
 			point.m_x = (float)x1;
@@ -157,7 +159,7 @@ namespace A
 			string text, ImGearVectorColorEx color, int width, int height)
 		{
 			ImGearVectorEntityText entity = (ImGearVectorEntityText)page.VectorData.CreateEntity(
-				ImGearVectEntities.Text);
+				ImGearVectEntities.TEXT);
 			ImGearVectorTextObject textObject = entity.GetTextObject(0);
 
 			textObject.SetTextColor(color);
@@ -177,108 +179,108 @@ namespace A
 			// 96, which uses 0..40. Keep the array size in step with the entries, because an unset
 			// slot has a null Code and FindChannelRange would throw on it.
 			ChannelRange[] ranges = new ChannelRange[102];
-			ranges[0]  = new ChannelRange(YAC.B(44149), YAC.B(44170), -1.0, 2.0);
-			ranges[1]  = new ChannelRange(YAC.B(44183), YAC.B(44204), -1.0, 2.0);
-			ranges[2]  = new ChannelRange(YAC.B(44253), YAC.B(44274), -1.0, 2.0);
-			ranges[3]  = new ChannelRange(YAC.B(44345), YAC.B(44366), -1.0, 2.0);
-			ranges[4]  = new ChannelRange(YAC.B(44437), YAC.B(44458), -1.0, 2.0);
-			ranges[5]  = new ChannelRange(YAC.B(44529), YAC.B(44550), -1.0, 2.0);
-			ranges[6]  = new ChannelRange(YAC.B(44621), YAC.B(44642), -1.0, 2.0);
-			ranges[7]  = new ChannelRange(YAC.B(44663), YAC.B(44684), -1.0, 2.0);
-			ranges[8]  = new ChannelRange(YAC.B(44757), YAC.B(44778), -1.0, 2.0);
-			ranges[9]  = new ChannelRange(YAC.B(44795), YAC.B(44816), -1.0, 2.0);
-			ranges[10] = new ChannelRange(YAC.B(44833), YAC.B(44854), -1.0, 2.0);
-			ranges[11] = new ChannelRange(YAC.B(44871), YAC.B(44892), -1.0, 2.0);
-			ranges[12] = new ChannelRange(YAC.B(44911), YAC.B(44932), -1.0, 2.0);
-			ranges[13] = new ChannelRange(YAC.B(44945), YAC.B(44966), -1.0, 2.0);
-			ranges[14] = new ChannelRange(YAC.B(44983), YAC.B(45004), -1.0, 2.0);
-			ranges[15] = new ChannelRange(YAC.B(45029), YAC.B(45050), -1.0, 2.0);
-			ranges[16] = new ChannelRange(YAC.B(45071), YAC.B(45092), -1.0, 2.0);
-			ranges[17] = new ChannelRange(YAC.B(45109), YAC.B(45130), -1.0, 2.0);
-			ranges[18] = new ChannelRange(YAC.B(45155), YAC.B(45176), -1.0, 2.0);
-			ranges[19] = new ChannelRange(YAC.B(45221), YAC.B(45242), -1.0, 2.0);
-			ranges[20] = new ChannelRange(YAC.B(45311), YAC.B(45332), -1.0, 2.0);
-			ranges[21] = new ChannelRange(YAC.B(45345), YAC.B(45366), -1.0, 2.0);
-			ranges[22] = new ChannelRange(YAC.B(45387), YAC.B(45408), -1.0, 2.0);
-			ranges[23] = new ChannelRange(YAC.B(45421), YAC.B(45442), -1.0, 2.0);
-			ranges[24] = new ChannelRange(YAC.B(45463), YAC.B(45484), -1.0, 2.0);
-			ranges[25] = new ChannelRange(YAC.B(45497), YAC.B(45518), -1.0, 2.0);
-			ranges[26] = new ChannelRange(YAC.B(45539), YAC.B(45558), -1.0, 2.0);
-			ranges[27] = new ChannelRange(YAC.B(45595), YAC.B(45616), -1.0, 2.0);
-			ranges[28] = new ChannelRange(YAC.B(45645), YAC.B(45666), -1.0, 2.0);
-			ranges[29] = new ChannelRange(YAC.B(45711), YAC.B(45732), -1.0, 2.0);
-			ranges[30] = new ChannelRange(YAC.B(45769), YAC.B(45788), -1.0, 2.0);
-			ranges[31] = new ChannelRange(YAC.B(45803), YAC.B(45824), -1.0, 2.0);
-			ranges[32] = new ChannelRange(YAC.B(45847), YAC.B(45868), -1.0, 2.0);
-			ranges[33] = new ChannelRange(YAC.B(45885), YAC.B(45906), -1.0, 2.0);
-			ranges[34] = new ChannelRange(YAC.B(45955), YAC.B(45976), -1.0, 2.0);
-			ranges[35] = new ChannelRange(YAC.B(46049), YAC.B(46070), -1.0, 2.0);
-			ranges[36] = new ChannelRange(YAC.B(46097), YAC.B(46118), -1.0, 2.0);
-			ranges[37] = new ChannelRange(YAC.B(46153), YAC.B(46174), -1.0, 2.0);
-			ranges[38] = new ChannelRange(YAC.B(46201), YAC.B(46222), -1.0, 2.0);
-			ranges[39] = new ChannelRange(YAC.B(46257), YAC.B(46278), -1.0, 2.0);
-			ranges[40] = new ChannelRange(YAC.B(46291), YAC.B(46312), -1.0, 2.0);
-			ranges[41] = new ChannelRange(YAC.B(46333), YAC.B(46354), -1.0, 2.0);
-			ranges[42] = new ChannelRange(YAC.B(46383), YAC.B(46404), -1.0, 2.0);
-			ranges[43] = new ChannelRange(YAC.B(46441), YAC.B(46460), -1.0, 2.0);
-			ranges[44] = new ChannelRange(YAC.B(46475), YAC.B(46496), -1.0, 2.0);
-			ranges[45] = new ChannelRange(YAC.B(46519), YAC.B(46538), -1.0, 2.0);
-			ranges[46] = new ChannelRange(YAC.B(46553), YAC.B(46574), -1.0, 2.0);
-			ranges[47] = new ChannelRange(YAC.B(46597), YAC.B(46618), -1.0, 2.0);
-			ranges[48] = new ChannelRange(YAC.B(46635), YAC.B(46656), -1.0, 2.0);
-			ranges[49] = new ChannelRange(YAC.B(46681), YAC.B(46700), -1.0, 2.0);
-			ranges[50] = new ChannelRange(YAC.B(46715), YAC.B(46736), -1.0, 2.0);
-			ranges[51] = new ChannelRange(YAC.B(46759), YAC.B(46780), -1.0, 2.0);
-			ranges[52] = new ChannelRange(YAC.B(46797), YAC.B(46818), -1.0, 2.0);
-			ranges[53] = new ChannelRange(YAC.B(46843), YAC.B(46862), -1.0, 2.0);
-			ranges[54] = new ChannelRange(YAC.B(46877), YAC.B(46898), -1.0, 2.0);
-			ranges[55] = new ChannelRange(YAC.B(46921), YAC.B(46942), -1.0, 2.0);
-			ranges[56] = new ChannelRange(YAC.B(46959), YAC.B(46980), -1.0, 2.0);
-			ranges[57] = new ChannelRange(YAC.B(47005), YAC.B(47024), -1.0, 2.0);
-			ranges[58] = new ChannelRange(YAC.B(47039), YAC.B(47060), -1.0, 2.0);
-			ranges[59] = new ChannelRange(YAC.B(47083), YAC.B(47104), -1.0, 2.0);
-			ranges[60] = new ChannelRange(YAC.B(47121), YAC.B(47142), -1.0, 2.0);
-			ranges[61] = new ChannelRange(YAC.B(47167), YAC.B(47186), -1.0, 2.0);
-			ranges[62] = new ChannelRange(YAC.B(47201), YAC.B(47222), -1.0, 2.0);
-			ranges[63] = new ChannelRange(YAC.B(47245), YAC.B(47266), -1.0, 2.0);
-			ranges[64] = new ChannelRange(YAC.B(47283), YAC.B(47304), -1.0, 2.0);
-			ranges[65] = new ChannelRange(YAC.B(47329), YAC.B(47348), -1.0, 2.0);
-			ranges[66] = new ChannelRange(YAC.B(47363), YAC.B(47384), -1.0, 2.0);
-			ranges[67] = new ChannelRange(YAC.B(47407), YAC.B(47428), -1.0, 2.0);
-			ranges[68] = new ChannelRange(YAC.B(47445), YAC.B(47466), -1.0, 2.0);
-			ranges[69] = new ChannelRange(YAC.B(47491), YAC.B(47512), -1.0, 2.0);
-			ranges[70] = new ChannelRange(YAC.B(47527), YAC.B(47548), -1.0, 2.0);
-			ranges[71] = new ChannelRange(YAC.B(47571), YAC.B(47592), -1.0, 2.0);
-			ranges[72] = new ChannelRange(YAC.B(47609), YAC.B(47630), -1.0, 2.0);
-			ranges[73] = new ChannelRange(YAC.B(47655), YAC.B(47676), -1.0, 2.0);
-			ranges[74] = new ChannelRange(YAC.B(47691), YAC.B(47712), -1.0, 2.0);
-			ranges[75] = new ChannelRange(YAC.B(47735), YAC.B(47756), -1.0, 2.0);
-			ranges[76] = new ChannelRange(YAC.B(47773), YAC.B(47794), -1.0, 2.0);
-			ranges[77] = new ChannelRange(YAC.B(47819), YAC.B(47840), -1.0, 2.0);
-			ranges[78] = new ChannelRange(YAC.B(47853), YAC.B(47874), -1.0, 2.0);
-			ranges[79] = new ChannelRange(YAC.B(47895), YAC.B(47916), -1.0, 2.0);
-			ranges[80] = new ChannelRange(YAC.B(47929), YAC.B(47950), -1.0, 2.0);
-			ranges[81] = new ChannelRange(YAC.B(47971), YAC.B(47992), -1.0, 2.0);
-			ranges[82] = new ChannelRange(YAC.B(48005), YAC.B(48026), -1.0, 2.0);
-			ranges[83] = new ChannelRange(YAC.B(48047), YAC.B(48060),   0.0, 200.0);
-			ranges[84] = new ChannelRange(YAC.B(48109), YAC.B(48122),   0.0, 200.0);
-			ranges[85] = new ChannelRange(YAC.B(48201), YAC.B(48214),   0.0, 200.0);
-			ranges[86] = new ChannelRange(YAC.B(48267), YAC.B(48280),   0.0, 200.0);
-			ranges[87] = new ChannelRange(YAC.B(48345), YAC.B(48358),   0.0, 200.0);
-			ranges[88] = new ChannelRange(YAC.B(48431), YAC.B(48444),   0.0, 200.0);
-			ranges[89] = new ChannelRange(YAC.B(48509), YAC.B(48522),   0.0, 200.0);
-			ranges[90] = new ChannelRange(YAC.B(48583), YAC.B(48596),   0.0, 200.0);
-			ranges[91] = new ChannelRange(YAC.B(48655), YAC.B(48668),   0.0, 200.0);
-			ranges[92] = new ChannelRange(YAC.B(48733), YAC.B(48746),   0.0, 200.0);
-			ranges[93] = new ChannelRange(YAC.B(48825), YAC.B(48838),   0.0, 200.0);
-			ranges[94] = new ChannelRange(YAC.B(48925), YAC.B(48938),   0.0, 200.0);
-			ranges[95] = new ChannelRange(YAC.B(49007), YAC.B(49020),   0.0, 200.0);
-			ranges[96] = new ChannelRange(YAC.B(49101), YAC.B(49114),   0.0, 40.0);
-			ranges[97] = new ChannelRange(YAC.B(49201), YAC.B(49214),   0.0, 200.0);
-			ranges[98] = new ChannelRange(YAC.B(49299), YAC.B(49312),   0.0, 200.0);
-			ranges[99] = new ChannelRange(YAC.B(49373), YAC.B(49386),   0.0, 200.0);
-			ranges[100]= new ChannelRange(YAC.B(49453), YAC.B(49466),   0.0, 200.0);
-			ranges[101]= new ChannelRange(YAC.B(49529), YAC.B(49542),   0.0, 200.0);
+			ranges[0]  = new ChannelRange(StringResources.Get(44149), StringResources.Get(44170), -1.0, 2.0);
+			ranges[1]  = new ChannelRange(StringResources.Get(44183), StringResources.Get(44204), -1.0, 2.0);
+			ranges[2]  = new ChannelRange(StringResources.Get(44253), StringResources.Get(44274), -1.0, 2.0);
+			ranges[3]  = new ChannelRange(StringResources.Get(44345), StringResources.Get(44366), -1.0, 2.0);
+			ranges[4]  = new ChannelRange(StringResources.Get(44437), StringResources.Get(44458), -1.0, 2.0);
+			ranges[5]  = new ChannelRange(StringResources.Get(44529), StringResources.Get(44550), -1.0, 2.0);
+			ranges[6]  = new ChannelRange(StringResources.Get(44621), StringResources.Get(44642), -1.0, 2.0);
+			ranges[7]  = new ChannelRange(StringResources.Get(44663), StringResources.Get(44684), -1.0, 2.0);
+			ranges[8]  = new ChannelRange(StringResources.Get(44757), StringResources.Get(44778), -1.0, 2.0);
+			ranges[9]  = new ChannelRange(StringResources.Get(44795), StringResources.Get(44816), -1.0, 2.0);
+			ranges[10] = new ChannelRange(StringResources.Get(44833), StringResources.Get(44854), -1.0, 2.0);
+			ranges[11] = new ChannelRange(StringResources.Get(44871), StringResources.Get(44892), -1.0, 2.0);
+			ranges[12] = new ChannelRange(StringResources.Get(44911), StringResources.Get(44932), -1.0, 2.0);
+			ranges[13] = new ChannelRange(StringResources.Get(44945), StringResources.Get(44966), -1.0, 2.0);
+			ranges[14] = new ChannelRange(StringResources.Get(44983), StringResources.Get(45004), -1.0, 2.0);
+			ranges[15] = new ChannelRange(StringResources.Get(45029), StringResources.Get(45050), -1.0, 2.0);
+			ranges[16] = new ChannelRange(StringResources.Get(45071), StringResources.Get(45092), -1.0, 2.0);
+			ranges[17] = new ChannelRange(StringResources.Get(45109), StringResources.Get(45130), -1.0, 2.0);
+			ranges[18] = new ChannelRange(StringResources.Get(45155), StringResources.Get(45176), -1.0, 2.0);
+			ranges[19] = new ChannelRange(StringResources.Get(45221), StringResources.Get(45242), -1.0, 2.0);
+			ranges[20] = new ChannelRange(StringResources.Get(45311), StringResources.Get(45332), -1.0, 2.0);
+			ranges[21] = new ChannelRange(StringResources.Get(45345), StringResources.Get(45366), -1.0, 2.0);
+			ranges[22] = new ChannelRange(StringResources.Get(45387), StringResources.Get(45408), -1.0, 2.0);
+			ranges[23] = new ChannelRange(StringResources.Get(45421), StringResources.Get(45442), -1.0, 2.0);
+			ranges[24] = new ChannelRange(StringResources.Get(45463), StringResources.Get(45484), -1.0, 2.0);
+			ranges[25] = new ChannelRange(StringResources.Get(45497), StringResources.Get(45518), -1.0, 2.0);
+			ranges[26] = new ChannelRange(StringResources.Get(45539), StringResources.Get(45558), -1.0, 2.0);
+			ranges[27] = new ChannelRange(StringResources.Get(45595), StringResources.Get(45616), -1.0, 2.0);
+			ranges[28] = new ChannelRange(StringResources.Get(45645), StringResources.Get(45666), -1.0, 2.0);
+			ranges[29] = new ChannelRange(StringResources.Get(45711), StringResources.Get(45732), -1.0, 2.0);
+			ranges[30] = new ChannelRange(StringResources.Get(45769), StringResources.Get(45788), -1.0, 2.0);
+			ranges[31] = new ChannelRange(StringResources.Get(45803), StringResources.Get(45824), -1.0, 2.0);
+			ranges[32] = new ChannelRange(StringResources.Get(45847), StringResources.Get(45868), -1.0, 2.0);
+			ranges[33] = new ChannelRange(StringResources.Get(45885), StringResources.Get(45906), -1.0, 2.0);
+			ranges[34] = new ChannelRange(StringResources.Get(45955), StringResources.Get(45976), -1.0, 2.0);
+			ranges[35] = new ChannelRange(StringResources.Get(46049), StringResources.Get(46070), -1.0, 2.0);
+			ranges[36] = new ChannelRange(StringResources.Get(46097), StringResources.Get(46118), -1.0, 2.0);
+			ranges[37] = new ChannelRange(StringResources.Get(46153), StringResources.Get(46174), -1.0, 2.0);
+			ranges[38] = new ChannelRange(StringResources.Get(46201), StringResources.Get(46222), -1.0, 2.0);
+			ranges[39] = new ChannelRange(StringResources.Get(46257), StringResources.Get(46278), -1.0, 2.0);
+			ranges[40] = new ChannelRange(StringResources.Get(46291), StringResources.Get(46312), -1.0, 2.0);
+			ranges[41] = new ChannelRange(StringResources.Get(46333), StringResources.Get(46354), -1.0, 2.0);
+			ranges[42] = new ChannelRange(StringResources.Get(46383), StringResources.Get(46404), -1.0, 2.0);
+			ranges[43] = new ChannelRange(StringResources.Get(46441), StringResources.Get(46460), -1.0, 2.0);
+			ranges[44] = new ChannelRange(StringResources.Get(46475), StringResources.Get(46496), -1.0, 2.0);
+			ranges[45] = new ChannelRange(StringResources.Get(46519), StringResources.Get(46538), -1.0, 2.0);
+			ranges[46] = new ChannelRange(StringResources.Get(46553), StringResources.Get(46574), -1.0, 2.0);
+			ranges[47] = new ChannelRange(StringResources.Get(46597), StringResources.Get(46618), -1.0, 2.0);
+			ranges[48] = new ChannelRange(StringResources.Get(46635), StringResources.Get(46656), -1.0, 2.0);
+			ranges[49] = new ChannelRange(StringResources.Get(46681), StringResources.Get(46700), -1.0, 2.0);
+			ranges[50] = new ChannelRange(StringResources.Get(46715), StringResources.Get(46736), -1.0, 2.0);
+			ranges[51] = new ChannelRange(StringResources.Get(46759), StringResources.Get(46780), -1.0, 2.0);
+			ranges[52] = new ChannelRange(StringResources.Get(46797), StringResources.Get(46818), -1.0, 2.0);
+			ranges[53] = new ChannelRange(StringResources.Get(46843), StringResources.Get(46862), -1.0, 2.0);
+			ranges[54] = new ChannelRange(StringResources.Get(46877), StringResources.Get(46898), -1.0, 2.0);
+			ranges[55] = new ChannelRange(StringResources.Get(46921), StringResources.Get(46942), -1.0, 2.0);
+			ranges[56] = new ChannelRange(StringResources.Get(46959), StringResources.Get(46980), -1.0, 2.0);
+			ranges[57] = new ChannelRange(StringResources.Get(47005), StringResources.Get(47024), -1.0, 2.0);
+			ranges[58] = new ChannelRange(StringResources.Get(47039), StringResources.Get(47060), -1.0, 2.0);
+			ranges[59] = new ChannelRange(StringResources.Get(47083), StringResources.Get(47104), -1.0, 2.0);
+			ranges[60] = new ChannelRange(StringResources.Get(47121), StringResources.Get(47142), -1.0, 2.0);
+			ranges[61] = new ChannelRange(StringResources.Get(47167), StringResources.Get(47186), -1.0, 2.0);
+			ranges[62] = new ChannelRange(StringResources.Get(47201), StringResources.Get(47222), -1.0, 2.0);
+			ranges[63] = new ChannelRange(StringResources.Get(47245), StringResources.Get(47266), -1.0, 2.0);
+			ranges[64] = new ChannelRange(StringResources.Get(47283), StringResources.Get(47304), -1.0, 2.0);
+			ranges[65] = new ChannelRange(StringResources.Get(47329), StringResources.Get(47348), -1.0, 2.0);
+			ranges[66] = new ChannelRange(StringResources.Get(47363), StringResources.Get(47384), -1.0, 2.0);
+			ranges[67] = new ChannelRange(StringResources.Get(47407), StringResources.Get(47428), -1.0, 2.0);
+			ranges[68] = new ChannelRange(StringResources.Get(47445), StringResources.Get(47466), -1.0, 2.0);
+			ranges[69] = new ChannelRange(StringResources.Get(47491), StringResources.Get(47512), -1.0, 2.0);
+			ranges[70] = new ChannelRange(StringResources.Get(47527), StringResources.Get(47548), -1.0, 2.0);
+			ranges[71] = new ChannelRange(StringResources.Get(47571), StringResources.Get(47592), -1.0, 2.0);
+			ranges[72] = new ChannelRange(StringResources.Get(47609), StringResources.Get(47630), -1.0, 2.0);
+			ranges[73] = new ChannelRange(StringResources.Get(47655), StringResources.Get(47676), -1.0, 2.0);
+			ranges[74] = new ChannelRange(StringResources.Get(47691), StringResources.Get(47712), -1.0, 2.0);
+			ranges[75] = new ChannelRange(StringResources.Get(47735), StringResources.Get(47756), -1.0, 2.0);
+			ranges[76] = new ChannelRange(StringResources.Get(47773), StringResources.Get(47794), -1.0, 2.0);
+			ranges[77] = new ChannelRange(StringResources.Get(47819), StringResources.Get(47840), -1.0, 2.0);
+			ranges[78] = new ChannelRange(StringResources.Get(47853), StringResources.Get(47874), -1.0, 2.0);
+			ranges[79] = new ChannelRange(StringResources.Get(47895), StringResources.Get(47916), -1.0, 2.0);
+			ranges[80] = new ChannelRange(StringResources.Get(47929), StringResources.Get(47950), -1.0, 2.0);
+			ranges[81] = new ChannelRange(StringResources.Get(47971), StringResources.Get(47992), -1.0, 2.0);
+			ranges[82] = new ChannelRange(StringResources.Get(48005), StringResources.Get(48026), -1.0, 2.0);
+			ranges[83] = new ChannelRange(StringResources.Get(48047), StringResources.Get(48060),   0.0, 200.0);
+			ranges[84] = new ChannelRange(StringResources.Get(48109), StringResources.Get(48122),   0.0, 200.0);
+			ranges[85] = new ChannelRange(StringResources.Get(48201), StringResources.Get(48214),   0.0, 200.0);
+			ranges[86] = new ChannelRange(StringResources.Get(48267), StringResources.Get(48280),   0.0, 200.0);
+			ranges[87] = new ChannelRange(StringResources.Get(48345), StringResources.Get(48358),   0.0, 200.0);
+			ranges[88] = new ChannelRange(StringResources.Get(48431), StringResources.Get(48444),   0.0, 200.0);
+			ranges[89] = new ChannelRange(StringResources.Get(48509), StringResources.Get(48522),   0.0, 200.0);
+			ranges[90] = new ChannelRange(StringResources.Get(48583), StringResources.Get(48596),   0.0, 200.0);
+			ranges[91] = new ChannelRange(StringResources.Get(48655), StringResources.Get(48668),   0.0, 200.0);
+			ranges[92] = new ChannelRange(StringResources.Get(48733), StringResources.Get(48746),   0.0, 200.0);
+			ranges[93] = new ChannelRange(StringResources.Get(48825), StringResources.Get(48838),   0.0, 200.0);
+			ranges[94] = new ChannelRange(StringResources.Get(48925), StringResources.Get(48938),   0.0, 200.0);
+			ranges[95] = new ChannelRange(StringResources.Get(49007), StringResources.Get(49020),   0.0, 200.0);
+			ranges[96] = new ChannelRange(StringResources.Get(49101), StringResources.Get(49114),   0.0, 40.0);
+			ranges[97] = new ChannelRange(StringResources.Get(49201), StringResources.Get(49214),   0.0, 200.0);
+			ranges[98] = new ChannelRange(StringResources.Get(49299), StringResources.Get(49312),   0.0, 200.0);
+			ranges[99] = new ChannelRange(StringResources.Get(49373), StringResources.Get(49386),   0.0, 200.0);
+			ranges[100]= new ChannelRange(StringResources.Get(49453), StringResources.Get(49466),   0.0, 200.0);
+			ranges[101]= new ChannelRange(StringResources.Get(49529), StringResources.Get(49542),   0.0, 200.0);
 			return ranges;
 		}
 		private RangeMatch	FindChannelRange(ChannelRange[] ranges, string code)
@@ -299,9 +301,9 @@ namespace A
 
 			return ret;
 		}
-		private ImGearPage	 BuildWaveformPage(KF stream, int pageIndex, CN loadContext, TZ options)
+		private ImGearPage	 BuildWaveformPage(EndianStream stream, int pageIndex, IGFormatCommands loadContext, FormatOptions options)
         {
-			YUD.RO(YUD.B);
+			App.VectorInterop.NativeVectorMethods.GpbVectSetLicenseInfo(App.VectorInterop.NativeVectorMethods.EncodedKeyData);
 			ImGearMetadataNode	root = this.datasetPage.Metadata.Child;
 			ImGearMetadataNodeList rootNodes = ((ImGearMetadataTree)root).Children;
 			ImGearMetadataNode	waveformSequence = PAC.MNB(rootNodes,
@@ -311,7 +313,7 @@ namespace A
 			// Each item of the waveform sequence is one page. An index past the end raises
 			// IndexOutOfRange with the count and the index.
 			if(((ImGearMetadataTree)waveformSequence).Children.Count <= pageIndex)
-				ImGearException.ThrowError(ImGearErrorCodes.IndexOutOfRange, YAC.B(49627), 
+				ImGearException.ThrowError(ImGearErrorCodes.INDEX_OUT_OF_RANGE, StringResources.Get(49627), 
 					((ImGearMetadataTree)waveformSequence).Children.Count, 
 					pageIndex);
 
@@ -362,7 +364,7 @@ namespace A
 			// overflowing.
 			if((long)channelCount * (long)sampleCount > availableSamples ||
 				((ImGearMetadataTree)channelDefinitions).Children.Count < channelCount)
-				ImGearException.ThrowError(ImGearErrorCodes.IndexOutOfRange);
+				ImGearException.ThrowError(ImGearErrorCodes.INDEX_OUT_OF_RANGE);
 
 	        //////////////
 			// PAGE SIZE
@@ -390,7 +392,7 @@ namespace A
 			ImGearVectorView	view	= page.VectorData.CreateView();
 			page.VectorData.ActiveViewIndex = 0; //Display this view.
 			view.Content = page.VectorData.CreateEntity(
-				ImGearVectEntities.Block);
+				ImGearVectEntities.BLOCK);
 
 			//Background
 			ImGearVectorColor	background = new ImGearVectorColor();
@@ -410,7 +412,7 @@ namespace A
 			black.m_color.m_a		= 255; black.m_flags	= -1;//Black
 
 			page.VectorData.GetLinetypeIndex(0, 0.0f);
-			page.VectorData.GetFilltypeIndex(ImGearVectFillPattern.None);
+			page.VectorData.GetFilltypeIndex(ImGearVectFillPattern.SOLID);
 
 			bounds.m_xmin = 0;
 			bounds.m_xmax = sampleCount + 100;
@@ -438,7 +440,7 @@ namespace A
 			view.Focus = maxSize * 50;
 			view.Move(centerX, centerY, centerZ + 2 * view.Focus);
 
-			this.AddText(page, container, 0f, 0f, patientName +  YAC.B(49710) + patientId,
+			this.AddText(page, container, 0f, 0f, patientName +  StringResources.Get(49710) + patientId,
 				black, 20, 40);
 
 			////////////////////////
@@ -459,7 +461,7 @@ namespace A
 			{
 				samples = (ushort[])waveformData.Data;
 
-				polyline	= (ImGearVectorEntityPolyline)page.VectorData.CreateEntity(ImGearVectEntities.Polyline);
+				polyline	= (ImGearVectorEntityPolyline)page.VectorData.CreateEntity(ImGearVectEntities.POLYLINE);
 				vertices	= polyline.GetVertexCont();
 
 				ImGearMetadataNodeList	sourceNodes = ((ImGearMetadataTree)((ImGearMetadataTree)channelDefinitions).Children[channel] as ImGearMetadataTree)
@@ -493,7 +495,7 @@ namespace A
 				maxValue	= -10000;
 				unitScale = 1;
 				
-				if(unitsCode.Equals(YAC.B(49719)))
+				if(unitsCode.Equals(StringResources.Get(49719)))
 				{
 					unitScale	= 1000;
 				}
@@ -626,24 +628,24 @@ namespace A
 			return page;
 		}
 		//REVISE PAGE
-		public override bool BO(KF stream)
+		public override bool CanBeDetected(EndianStream stream)
         {
-			ImGearException.ThrowError(ImGearErrorCodes.NotImplemented);
+			ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET);
             return false;
 		}
 		//LOAD DOCUMENT (load info)
-		public override bool BO(KF stream, ref UZ info, TZ options, ImGearLoadOptions loadOptions)
+		public override bool CanBeDetected(EndianStream stream, ref IGDetectData info, FormatOptions options, ImGearLoadOptions loadOptions)
         {
 			bool	result = false;
-			// The header probe starts only if 132 bytes are readable. The stream's FC value is
+			// The header probe starts only if 132 bytes are readable. The stream's ByteOrder is
 			// saved and put back, so the probe leaves the stream where it found it.
-			if(stream.RB(132))
+			if(stream.CheckLength(132))
 			{
-				UL	savedLock	= stream.FC;
+				IGByteOrder	savedLock	= stream.ByteOrder;
 				EAC.SZB header = new EAC.SZB();
 				result = EAC.QMB(stream, header, options as LZB.KZB);
-				// FC is restored even when QMB returns false, but not if it throws.
-				stream.FC	= savedLock;
+				// ByteOrder is restored even when QMB returns false, but not if it throws.
+				stream.ByteOrder	= savedLock;
 			}
 			return result;
 		}

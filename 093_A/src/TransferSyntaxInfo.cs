@@ -1,3 +1,4 @@
+using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Formats.DICOM;
 
@@ -11,7 +12,7 @@ namespace A
     {
         public ImGearDICOMTransferSyntaxes Syntax;
 
-        public UL Identifier;
+        public IGByteOrder Identifier;
 
         /// <summary>
         /// Tells the reader whether each element carries its value representation or must look it
@@ -21,7 +22,7 @@ namespace A
 
         public ImGearCompressions Compression;
 
-        public TransferSyntaxInfo(ImGearDICOMTransferSyntaxes syntax, UL identifier, bool isExplicitVR, ImGearCompressions compression)
+        public TransferSyntaxInfo(ImGearDICOMTransferSyntaxes syntax, IGByteOrder identifier, bool isExplicitVR, ImGearCompressions compression)
         {
             this.Syntax = syntax;
             this.Identifier = identifier;

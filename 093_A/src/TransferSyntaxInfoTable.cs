@@ -1,3 +1,4 @@
+using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Formats.DICOM;
 namespace A
@@ -11,56 +12,56 @@ namespace A
 		/// <summary>
 		/// UNKNOWN must stay last, because both Find overloads fall back to the final entry.
 		/// </summary>
-		public static EZB[] Entries = new EZB[40]
+		public static TransferSyntaxInfo[] Entries = new TransferSyntaxInfo[40]
 		{
-			new EZB(ImGearDICOMTransferSyntaxes.DEFAULT, (UL)0uL, false, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.IMPLICIT_VR_LE, (UL)0uL, false, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.EXPLICIT_VR_LE, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.EXPLICIT_VR_BE, (UL)1uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.RLE, (UL)0uL, true, ImGearCompressions.PACKBITS),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_BASELINE_PR_1, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_LOSSY, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_EXTENDED_PR_2_4, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_EXTENDED_PR_3_5, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_SPECTRAL_NONH_PR_6_8, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_SPECTRAL_NONH_PR_7_9, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_FULL_PROG_NONH_PR_10_12, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_FULL_PROG_NONH_PR_11_13, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_NONH_PR_14, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_NONH_PR_15, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_EXTENDED_HIER_PR_16_18, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_EXTENDED_HIER_PR_17_19, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_SPECTRAL_HIER_PR_20_22, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_SPECTRAL_HIER_PR_21_23, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_FULL_PROG_HIER_PR_24_26, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_FULL_PROG_HIER_PR_25_27, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_HIER_PR_28, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_HIER_PR_29, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_NONH_FIRSTORDER_PR_14, (UL)0uL, true, ImGearCompressions.JPEGLOSSY),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_LS_LOSSLESS, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_LS_LOSSY, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_2K_LOSSLESS_ONLY, (UL)0uL, true, ImGearCompressions.JPEG2000),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_2K, (UL)0uL, true, ImGearCompressions.JPEG2000),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_2000_PART_2_MULTI_COMPONENT_IMAGE_COMPRESSION_Lossless_Only, (UL)0uL, true, ImGearCompressions.JPEG2000),
-			new EZB(ImGearDICOMTransferSyntaxes.JPEG_2000_PART_2_MULTI_COMPONENT_IMAGE_COMPRESSION, (UL)0uL, true, ImGearCompressions.JPEG2000),
-			new EZB(ImGearDICOMTransferSyntaxes.JPIP_REFERENCED, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.JPIP_REFERENCED_DEFLATE, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.MPEG2_MAIN_PROFILE, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.MPEG2_MAIN_PROFILE_HIGH_LEVEL, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.MPEG4_AVC_H264_HIGH_PROFILE_LEVEL_4_1, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.MPEG4_AVC_H264_BD_COMPATIBLE_HIGH_PROFILE_LEVEL_4_1, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.RFC_2557_MIME_ENCAPSULATION, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.XML, (UL)0uL, true, ImGearCompressions.NONE),
-			new EZB(ImGearDICOMTransferSyntaxes.UNKNOWN, (UL)0uL, false, ImGearCompressions.NONE)
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.DEFAULT, (IGByteOrder)0uL, false, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.IMPLICIT_VR_LE, (IGByteOrder)0uL, false, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.EXPLICIT_VR_LE, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.EXPLICIT_VR_BE, (IGByteOrder)1uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.RLE, (IGByteOrder)0uL, true, ImGearCompressions.PACKED_BITS),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_BASELINE_PR_1, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_LOSSY, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_EXTENDED_PR_2_4, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_EXTENDED_PR_3_5, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_SPECTRAL_NONH_PR_6_8, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_SPECTRAL_NONH_PR_7_9, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_FULL_PROG_NONH_PR_10_12, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_FULL_PROG_NONH_PR_11_13, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_NONH_PR_14, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_NONH_PR_15, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_EXTENDED_HIER_PR_16_18, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_EXTENDED_HIER_PR_17_19, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_SPECTRAL_HIER_PR_20_22, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_SPECTRAL_HIER_PR_21_23, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_FULL_PROG_HIER_PR_24_26, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_FULL_PROG_HIER_PR_25_27, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_HIER_PR_28, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_HIER_PR_29, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_LOSSLESS_NONH_FIRSTORDER_PR_14, (IGByteOrder)0uL, true, ImGearCompressions.JPEG),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_LS_LOSSLESS, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_LS_LOSSY, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_2K_LOSSLESS_ONLY, (IGByteOrder)0uL, true, ImGearCompressions.JPEG2K),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_2K, (IGByteOrder)0uL, true, ImGearCompressions.JPEG2K),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_2000_PART_2_MULTI_COMPONENT_IMAGE_COMPRESSION_Lossless_Only, (IGByteOrder)0uL, true, ImGearCompressions.JPEG2K),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPEG_2000_PART_2_MULTI_COMPONENT_IMAGE_COMPRESSION, (IGByteOrder)0uL, true, ImGearCompressions.JPEG2K),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPIP_REFERENCED, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.JPIP_REFERENCED_DEFLATE, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.MPEG2_MAIN_PROFILE, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.MPEG2_MAIN_PROFILE_HIGH_LEVEL, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.MPEG4_AVC_H264_HIGH_PROFILE_LEVEL_4_1, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.MPEG4_AVC_H264_BD_COMPATIBLE_HIGH_PROFILE_LEVEL_4_1, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.RFC_2557_MIME_ENCAPSULATION, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.XML, (IGByteOrder)0uL, true, ImGearCompressions.NONE),
+			new TransferSyntaxInfo(ImGearDICOMTransferSyntaxes.UNKNOWN, (IGByteOrder)0uL, false, ImGearCompressions.NONE)
 		};
 
-		public static EZB Find(ImGearDICOMTransferSyntaxes syntax)
+		public static TransferSyntaxInfo Find(ImGearDICOMTransferSyntaxes syntax)
 		{
-			EZB[] entries = TransferSyntaxInfoTable.Entries;
-			foreach (EZB entry in entries)
+			TransferSyntaxInfo[] entries = TransferSyntaxInfoTable.Entries;
+			foreach (TransferSyntaxInfo entry in entries)
 			{
-				if (entry.A == syntax)
+				if (entry.Syntax == syntax)
 				{
 					return entry;
 				}
@@ -73,7 +74,7 @@ namespace A
 		/// A UID goes through TransferSyntaxTable first. An unmatched UID therefore yields the row
 		/// for that table's last syntax, not UNKNOWN.
 		/// </summary>
-		public static EZB Find(string uid)
+		public static TransferSyntaxInfo Find(string uid)
 		{
 			TransferSyntaxEntry syntaxEntry = TransferSyntaxTable.Find(uid);
 			ImGearDICOMTransferSyntaxes syntax = syntaxEntry.Syntax;

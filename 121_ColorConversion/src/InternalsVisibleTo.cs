@@ -15,3 +15,5 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("ImageFormats")]
 // The annotation (ART) module (parts 160/266).
 [assembly: InternalsVisibleTo("ImageGear.ART")]
+// The DICOM format add-on (part 093).
+[assembly: InternalsVisibleTo("ImageGear.Formats.DICOM")]

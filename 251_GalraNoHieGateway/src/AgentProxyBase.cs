@@ -14,7 +14,7 @@ using GalraNo.Core.Configuration;
 using GalraNo.Interfaces.BusinessLogicLayer;
 using GalraNo.Interfaces.TransportLayer;
 using GalraNo.Interfaces.TransportLayer.MessageHelpers;
-using GalraNo.Interfaces.RosettaMgr.ConfigManager;
+using static GalraNo.Interfaces.RosettaMgr.ConfigManager;
 
 namespace GalraNo.Hie.Gateway
 {

@@ -13,7 +13,7 @@ namespace GalraNo.Hie.Gateway
         /// Adds a certificate check extension only when inside a WCF operation and verification is
         /// on with details supplied; otherwise execute runs unchanged.
         /// </summary>
-        public object Communicate(SecurityElement security, Func<object, object> execute, ICoreLogger logger, dynamic request)
+        public dynamic Communicate(SecurityElement security, Func<dynamic, dynamic> execute, ICoreLogger logger, dynamic request)
         {
             if (OperationContext.Current != null && security != null && security.VerifyRemoteCertificate && security.RemoteCertificateDetails != null)
             {

@@ -10,6 +10,6 @@ namespace GalraNo.Hie.Gateway
     /// </summary>
     public interface ICommunicator
     {
-        object Communicate(SecurityElement security, Func<object, object> execute, ICoreLogger logger, object request);
+        dynamic Communicate(SecurityElement security, Func<dynamic, dynamic> execute, ICoreLogger logger, dynamic request);
     }
 }

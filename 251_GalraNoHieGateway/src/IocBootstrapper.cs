@@ -9,6 +9,7 @@ using GalraNo.Hie.Core.Extensions;
 using GalraNo.Hie.Core.Saml;
 using GalraNo.Hie.Core.Wcf;
 using GalraNo.Hie.Core.Wcf.ReliableMessaging;
+using GalraNo.Hie.ExternalServiceTypes;
 using GalraNo.Hie.Gateway.AdminChannel;
 using GalraNo.Hie.Gateway.AdminChannel.Crr;
 using GalraNo.Hie.Gateway.AdminChannel.EnterprisePref;
@@ -20,6 +21,7 @@ using GalraNo.Hie.Gateway.Contracts;
 using GalraNo.Hie.Gateway.Contracts.AdminChannelService.Agent;
 using GalraNo.Hie.Gateway.Contracts.AdminChannelService.AutoCcdImport;
 using GalraNo.Hie.Gateway.Contracts.AdminChannelService.CodeTable;
+using GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts;
 using GalraNo.Hie.Gateway.Contracts.AdminChannelService.ConfigurationOptions;
 using GalraNo.Hie.Gateway.Contracts.AdminChannelService.ExternalSystem;
 using GalraNo.Hie.Gateway.Contracts.AdminChannelService.HieConsentRule;
@@ -342,7 +344,7 @@ namespace GalraNo.Hie.Gateway
 			Mapper.CreateMap<CodeSet, CodeSetDto>();
 			Mapper.CreateMap<ExternalSystem, ExternalSystemDto>();
 			Mapper.CreateMap<GalraNo.Hie.Gateway.Contracts.Configuration.Saml, SamlOptions>();
-			Mapper.CreateMap<CodeDto, CodeBo>();
+			Mapper.CreateMap<CodeDto, GalraNo.Hie.Gateway.BusinessObjects.CodeBo>();
 			Mapper.CreateMap<AffinityDomainCodeDto, AffinityDomainCode>();
 			Mapper.CreateMap<AffinityDomainCode, AffinityDomainCodeDto>();
 			Mapper.CreateMap<HieConsentRuleDetail, HieConsentRuleDetailDto>();
@@ -413,14 +415,14 @@ namespace GalraNo.Hie.Gateway
 					r.Register<PrpaIn201306Uv02ResponseMapper>();
 					r.Register<PixSupplierResultsBoMapper>();
 					r.Register<PrpaIn201309Uv02RequestMapper>();
-					r.Register<PatientMapper>();
+					r.Register<GalraNo.Hie.Gateway.PatientServices.Mappers.PatientMapper>();
 					r.Register<PixBoMapper>();
 					r.Register<PatientFeedAckMapper>();
 					r.Register<Hl7AckBoMapper>();
-					r.Register<PrpaIn201301Uv02RequestMapper>();
+					r.Register<GalraNo.Hie.Gateway.PatientServices.Mappers.V3.PrpaIn201301Uv02RequestMapper>();
 					r.Register<PatientFeedMapper>();
-					r.Register<PrpaIn201302Uv02RequestMapper>();
-					r.Register<PrpaIn201304Uv02RequestMapper>();
+					r.Register<GalraNo.Hie.Gateway.PatientServices.Mappers.V3.PrpaIn201302Uv02RequestMapper>();
+					r.Register<GalraNo.Hie.Gateway.PatientServices.Mappers.V3.PrpaIn201304Uv02RequestMapper>();
 					// One factory instance is passed to every HL7 message mapper that takes a
 					// factory.
 					SymphoniaFactoryProvider factory = new SymphoniaFactoryProvider();

@@ -24,6 +24,12 @@ namespace GalraNo.Core.Extensions
             return string.Format(CultureInfo.CurrentCulture, format, args);
         }
 
+        /// <summary>The enum value of that name, any case ("PRACTICE" reads as Practice).</summary>
+        public static T AsEnum<T>(this string value) where T : struct
+        {
+            return (T)System.Enum.Parse(typeof(T), value, true);
+        }
+
         public static byte[] ToUtf8Bytes(this string text)
         {
             return text == null ? null : Encoding.UTF8.GetBytes(text);

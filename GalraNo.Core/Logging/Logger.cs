@@ -202,6 +202,7 @@ namespace GalraNo.Core.Logging
         public void Warning(string message) { Logger.Warning(m_Target, message); }
         public void Error(string message) { Logger.Error(m_Target, message); }
         public void Critical(string message) { Logger.Critical(Logger.FindLogWriter(m_Target), message); }
+        public string LoggerName { get { return m_Target; } }
     }
 
     /// <summary>An ICoreLogger that drops every message.</summary>
@@ -212,6 +213,7 @@ namespace GalraNo.Core.Logging
         public void Warning(string message) { }
         public void Error(string message) { }
         public void Critical(string message) { }
+        public string LoggerName { get { return null; } }
     }
 
     /// <summary>Where archived log files go: LogFiles\LogArchive beside the program.</summary>

@@ -86,5 +86,6 @@ namespace GalraNo.Core.Logging
         public void Warning(string message) { Logger.Warning(LogWriter, message); }
         public void Error(string message) { Logger.Error(LogWriter, message); }
         public void Critical(string message) { Logger.Critical(LogWriter, message); }
+        public string LoggerName { get { return LogWriter.Name; } }
     }
 }

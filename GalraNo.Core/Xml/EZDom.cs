@@ -201,6 +201,18 @@ namespace GalraNo.Core.Xml
             e.SetAttribute(name, value);
         }
 
+        /// <summary>The node's text.</summary>
+        public string InnerText
+        {
+            get { return InnerNode.InnerText; }
+        }
+
+        /// <summary>Sets the node's text to the id (its "D" form).</summary>
+        public EZNode SetNodeValue(string xpath, Guid value)
+        {
+            return SetNodeValue(xpath, value.ToString(), false);
+        }
+
         public EZNode SetNodeValue(string xpath, string value)
         {
             return SetNodeValue(xpath, value, false);

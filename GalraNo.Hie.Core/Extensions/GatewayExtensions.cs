@@ -69,12 +69,6 @@ namespace GalraNo.Hie.Core.Extensions
 
     public static class GatewayStringExtensions
     {
-        public static bool IsGuid(this string value)
-        {
-            Guid result;
-            return Guid.TryParse(value, out result);
-        }
-
         public static string HtmlEncode(this string value)
         {
             return WebUtility.HtmlEncode(value);
@@ -90,12 +84,6 @@ namespace GalraNo.Hie.Core.Extensions
         {
             return (T)Enum.Parse(typeof(T), value, true);
         }
-
-        /// <summary>The object that the XML text serializes (GalraNoXmlSerializer.Deserialize).</summary>
-        public static T Deserialize<T>(this string xml)
-        {
-            return GalraNoXmlSerializer.Deserialize<T>(xml);
-        }
     }
 
     public static class ItemExtensions
@@ -104,6 +92,108 @@ namespace GalraNo.Hie.Core.Extensions
         public static List<T> AsList<T>(this T item)
         {
             return new List<T> { item };
+        }
+    }
+}
+
+namespace GalraNo.Hie.Core.Extensions
+{
+    public static class ObjectCastExtensions
+    {
+        /// <summary>The object as the type it is known to be (a cast that throws when it is not).</summary>
+        public static T As<T>(this object value)
+        {
+            return (T)value;
+        }
+    }
+}
+
+namespace GalraNo.Hie.Core.Extensions
+{
+    using System.Collections.Generic;
+    using System.Linq;
+
+    public static class GatewayCollectionExtensions
+    {
+        /// <summary>The items as an array; an empty array for none.</summary>
+        public static T[] ToArrayOrEmpty<T>(this IEnumerable<T> items)
+        {
+            return items == null ? new T[0] : items.ToArray();
+        }
+
+        /// <summary>The items as an array; null for none or an empty list.</summary>
+        public static T[] ToArrayOrNull<T>(this IEnumerable<T> items)
+        {
+            if (items == null) return null;
+            var array = items.ToArray();
+            return array.Length == 0 ? null : array;
+        }
+
+        /// <summary>Runs the action on each item; an item whose action throws is passed over.</summary>
+        public static void ForEachTry<T>(this IEnumerable<T> items, Action<T> action)
+        {
+            if (items == null) return;
+            foreach (var item in items)
+            {
+                try
+                {
+                    action(item);
+                }
+                catch (Exception)
+                {
+                }
+            }
+        }
+
+        /// <summary>The items joined with the separator.</summary>
+        public static string ToSeperatedString(this IEnumerable<string> items, string separator)
+        {
+            return items == null ? string.Empty : string.Join(separator, items);
+        }
+
+        /// <summary>True when the match holds for at least one item.</summary>
+        public static bool TrueForOne<T>(this IEnumerable<T> items, Func<T, bool> match)
+        {
+            return items != null && items.Any(match);
+        }
+    }
+
+    public static class GatewayComparisonExtensions
+    {
+        /// <summary>
+        /// Compares two texts only where both have a value: their equality, or the given result when
+        /// either is empty.
+        /// </summary>
+        public static bool CompareIfNotNullOrEmpty(this string left, string right, bool resultWhenEmpty)
+        {
+            if (string.IsNullOrEmpty(left) || string.IsNullOrEmpty(right)) return resultWhenEmpty;
+            return string.Equals(left, right);
+        }
+
+        /// <summary>
+        /// Compares two times only where both are set: their equality, or the given result when
+        /// either is DateTime.MinValue.
+        /// </summary>
+        public static bool ComparIfNotMinValue(this DateTime left, DateTime right, bool resultWhenMinValue)
+        {
+            if (left == DateTime.MinValue || right == DateTime.MinValue) return resultWhenMinValue;
+            return left == right;
+        }
+
+        public static int GetHashCodeIfNotNull(this string value)
+        {
+            return value == null ? 0 : value.GetHashCode();
+        }
+
+        public static int GetHashCodeIfNotNull(this DateTime value)
+        {
+            return value.GetHashCode();
+        }
+
+        /// <summary>The default value of the type (null for reference types).</summary>
+        public static object GetDefault(this Type type)
+        {
+            return type.IsValueType ? Activator.CreateInstance(type) : null;
         }
     }
 }

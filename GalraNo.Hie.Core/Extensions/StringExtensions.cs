@@ -32,6 +32,12 @@ namespace GalraNo.Hie.Core.Extensions
             return value.ToString("yyyyMMddHHmmss", CultureInfo.InvariantCulture);
         }
 
+        /// <summary>The time in UTC as an HL7 DTM (yyyyMMddHHmmss).</summary>
+        public static string ToUtcHl7DtmString(this DateTime value)
+        {
+            return value.ToUniversalTime().ToHl7DtmString();
+        }
+
         /// <summary>The time in UTC as an HL7 DTM (yyyyMMddHHmmss); null for no time.</summary>
         public static string ToUtcHl7DtmString(this DateTime? value)
         {
@@ -84,6 +90,12 @@ namespace GalraNo.Hie.Core.Extensions
         {
             XAttribute attribute = element.Attribute(name);
             return attribute == null ? string.Empty : attribute.Value;
+        }
+
+        /// <summary>True for no element or one without a value.</summary>
+        public static bool IsNullOrEmpty(this XElement element)
+        {
+            return element == null || string.IsNullOrEmpty(element.Value);
         }
 
         public static void RemoveIfExists(this XElement element)

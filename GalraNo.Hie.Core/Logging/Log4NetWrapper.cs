@@ -18,5 +18,6 @@ namespace GalraNo.Hie.Core.Logging
         public void Warning(string message) { log.Warn(message); }
         public void Error(string message) { log.Error(message); }
         public void Critical(string message) { log.Fatal(message); }
+        public string LoggerName { get { return log.Logger.Name; } }
     }
 }

@@ -137,6 +137,8 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
     public enum AcknowledgementDetailType { Critical, NonCritical, Full }
     public partial class MCCI_MT000100UV01Device : IHl7Device
     {
+        public MCCI_MT000100UV01Agent asAgent { get; set; }
+        public TEL[] telecom { get; set; }
         public EntityClassDevice classCode { get; set; }
         public string determinerCode { get; set; }
         public II[] id { get; set; }
@@ -227,6 +229,7 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
     }
     public partial class COCT_MT090003UV01AssignedEntity
     {
+        public COCT_MT090003UV01Organization Item { get; set; }
         public string classCode { get; set; }
         public II[] id { get; set; }
     }
@@ -242,6 +245,7 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
     }
     public partial class COCT_MT150003UV03Organization
     {
+        public ON[] name { get; set; }
         public string classCode { get; set; }
         public string determinerCode { get; set; }
         public II[] id { get; set; }
@@ -271,6 +275,7 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
     }
     public partial class MFMI_MT700701UV01PriorRegistration : IHl7PriorRegistration
     {
+        public CS statusCode { get; set; }
         public string classCode { get; set; }
         public string moodCode { get; set; }
         public MFMI_MT700701UV01Subject3 subject1 { get; set; }
@@ -422,6 +427,7 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
     }
     public partial class PRPA_MT201301UV02Patient : IHl7PatientWithDemographics
     {
+        public COCT_MT150003UV03Organization providerOrganization { get; set; }
         public string classCode { get; set; }
         public CS statusCode { get; set; }
         public II[] id { get; set; }
@@ -753,12 +759,14 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
     }
     public partial class PRPA_IN201309UV02QUQI_MT021001UV01ControlActProcess
     {
+        public QUQI_MT021001UV01AuthorOrPerformer[] authorOrPerformer { get; set; }
         public ActClassControlAct classCode { get; set; }
         public x_ActMoodIntentEvent moodCode { get; set; }
         public CD code { get; set; }
         public PRPA_MT201307UV02QueryByParameter queryByParameter { get; set; }
     }
-    public partial class PRPA_IN201301UV02 : IHl7MessageWithControlAct
+    /// <summary>The transmission and control act wrapper of PRPA_IN201301UV02 (its schema base type).</summary>
+    public partial class PRPA_IN201301UV02MCCI_MT000100UV01Message
     {
         public II id { get; set; }
         public TS creationTime { get; set; }
@@ -769,6 +777,9 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
         public MCCI_MT000100UV01Receiver[] receiver { get; set; }
         public MCCI_MT000100UV01Sender sender { get; set; }
         public PRPA_IN201301UV02MFMI_MT700701UV01ControlActProcess controlActProcess { get; set; }
+    }
+    public partial class PRPA_IN201301UV02 : PRPA_IN201301UV02MCCI_MT000100UV01Message, IHl7MessageWithControlAct
+    {
         public IHl7Sender Sender { get { return sender; } set { sender = (MCCI_MT000100UV01Sender)value; } }
         public IHl7Receiver[] Receiver { get { return receiver; } set { receiver = value == null ? null : System.Linq.Enumerable.ToArray(System.Linq.Enumerable.Cast<MCCI_MT000100UV01Receiver>(value)); } }
         public IHl7ControlActProcess ControlActProcess { get { return controlActProcess; } }
@@ -788,7 +799,8 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
         public IHl7Receiver[] Receiver { get { return receiver; } set { receiver = value == null ? null : System.Linq.Enumerable.ToArray(System.Linq.Enumerable.Cast<MCCI_MT000100UV01Receiver>(value)); } }
         public IHl7ControlActProcess ControlActProcess { get { return controlActProcess; } }
     }
-    public partial class PRPA_IN201304UV02 : IHl7MessageWithControlAct
+    /// <summary>The transmission and control act wrapper of PRPA_IN201304UV02 (its schema base type).</summary>
+    public partial class PRPA_IN201304UV02MCCI_MT000100UV01Message
     {
         public II id { get; set; }
         public TS creationTime { get; set; }
@@ -799,12 +811,16 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
         public MCCI_MT000100UV01Receiver[] receiver { get; set; }
         public MCCI_MT000100UV01Sender sender { get; set; }
         public PRPA_IN201304UV02MFMI_MT700701UV01ControlActProcess controlActProcess { get; set; }
+    }
+    public partial class PRPA_IN201304UV02 : PRPA_IN201304UV02MCCI_MT000100UV01Message, IHl7MessageWithControlAct
+    {
         public IHl7Sender Sender { get { return sender; } set { sender = (MCCI_MT000100UV01Sender)value; } }
         public IHl7Receiver[] Receiver { get { return receiver; } set { receiver = value == null ? null : System.Linq.Enumerable.ToArray(System.Linq.Enumerable.Cast<MCCI_MT000100UV01Receiver>(value)); } }
         public IHl7ControlActProcess ControlActProcess { get { return controlActProcess; } }
     }
     public partial class PRPA_IN201305UV02 : IHl7Message
     {
+        public CS versionCode { get; set; }
         public II id { get; set; }
         public TS creationTime { get; set; }
         public II interactionId { get; set; }
@@ -876,6 +892,56 @@ namespace GalraNo.Hie.ExternalServiceTypes.Hl7
         public IHl7Receiver[] Receiver { get { return receiver; } set { receiver = value == null ? null : System.Linq.Enumerable.ToArray(System.Linq.Enumerable.Cast<MCCI_MT000200UV01Receiver>(value)); } }
     }
     public partial class IVL_TS : TS
+    {
+    }
+}
+
+namespace GalraNo.Hie.ExternalServiceTypes.Hl7
+{
+    /// <summary>The organization a sending or receiving device acts for.</summary>
+    public partial class MCCI_MT000100UV01Agent
+    {
+        public string classCode { get; set; }
+        public MCCI_MT000100UV01Organization representedOrganization { get; set; }
+    }
+
+    public partial class MCCI_MT000100UV01Organization
+    {
+        public string classCode { get; set; }
+        public string determinerCode { get; set; }
+        public II[] id { get; set; }
+        public object notificationParty { get; set; }
+    }
+
+    public enum x_ParticipationAuthorPerformer { AUT, PRF }
+
+    /// <summary>Who authored or performed a query's control act: here a device.</summary>
+    public partial class QUQI_MT021001UV01AuthorOrPerformer
+    {
+        public x_ParticipationAuthorPerformer typeCode { get; set; }
+        public object Item { get; set; }
+    }
+
+    public partial class COCT_MT090300UV01AssignedDevice
+    {
+        public string classCode { get; set; }
+    }
+}
+
+namespace GalraNo.Hie.ExternalServiceTypes.Hl7
+{
+    /// <summary>A patient id of a PRPA_IN201302UV02 revise (its schema's own II type).</summary>
+    public partial class PRPA_MT201302UV02Patientid : II
+    {
+    }
+
+    /// <summary>An other id of a PRPA_IN201302UV02 revise (its schema's own II type).</summary>
+    public partial class PRPA_MT201302UV02OtherIDsid : II
+    {
+    }
+
+    /// <summary>The patient status of a PRPA_IN201302UV02 revise (its schema's own CS type).</summary>
+    public partial class PRPA_MT201302UV02PatientstatusCode : CS
     {
     }
 }

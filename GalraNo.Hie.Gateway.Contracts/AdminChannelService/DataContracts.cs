@@ -13,6 +13,8 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
     }
     public partial class SaveConfigurationRequest : IUserContextEnforceable
     {
+        public int NewExternalSystemId { get; set; }
+        public int OldExternalSystremId { get; set; }
         public UserContextDto UserContext { get; set; }
         public HieConfiguration HieConfiguration { get; set; }
     }
@@ -87,6 +89,7 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
     }
     public partial class PracticeDto
     {
+        public string EnterpriseId { get; set; }
         public string PracticeId { get; set; }
         public string PracticeName { get; set; }
         public string City { get; set; }
@@ -94,6 +97,10 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
     }
     public partial class ProviderMasterRequest : IUserContextEnforceable
     {
+        public Guid ProviderId { get; set; }
+        public int PageSize { get; set; }
+        public string SearchPhrase { get; set; }
+        public int PageNumber { get; set; }
         public UserContextDto UserContext { get; set; }
     }
     public partial class ProviderDto
@@ -128,6 +135,11 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ExternalSystem
     }
     public partial class ExternalSystemDto
     {
+        public ExternalSystemAuthDto ExternalSystemAuth { get; set; }
+        public ExternalSystemBaseTypeDto ExternalSystemBaseTypeDto { get; set; }
+        public int ExternalSystemId { get; set; }
+        public int ExternalSystemBaseId { get; set; }
+        public ExternalSystemContactInformationDto ExternalSystemContactInformation { get; set; }
         public int Id { get; set; }
         public string Name { get; set; }
     }
@@ -139,8 +151,21 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.HieConsentRule
     {
         public UserContextDto UserContext { get; set; }
     }
+    /// <summary>One detail of a consent rule (its row of hie_consent_rule_detail).</summary>
+    public class HieConsentRuleDetailDto
+    {
+        public Guid UniqId { get; set; }
+        public int RuleId { get; set; }
+        public int CreatedBy { get; set; }
+        public int ModifiedBy { get; set; }
+    }
+
     public partial class HieConsentRuleDto
     {
+        public string EnterpriseId { get; set; }
+        public string ExternalSystemName { get; set; }
+        public string PracticeName { get; set; }
+        public List<HieConsentRuleDetailDto> RuleDetails { get; set; }
         public int RuleId { get; set; }
         public string PracticeId { get; set; }
         public string ExternalSystemId { get; set; }
@@ -160,6 +185,7 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
     public enum ReferralRecipientDirection { Inbound, Outbound }
     public partial class HieRecipientDto : IUserContextEnforceable
     {
+        public int ExternalSystemId { get; set; }
         public UserContextDto UserContext { get; set; }
         public Guid Id { get; set; }
         public int CreatedBy { get; set; }
@@ -169,11 +195,13 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
     }
     public partial class GetHieRecipientByEmailRequest : IUserContextEnforceable
     {
+        public int ExternalSystemId { get; set; }
         public UserContextDto UserContext { get; set; }
         public string EmailAddress { get; set; }
     }
     public partial class DoesReferralRecipientExistRequest : IUserContextEnforceable
     {
+        public int ExternalSystemId { get; set; }
         public UserContextDto UserContext { get; set; }
         public string EmailAddress { get; set; }
         public ReferralRecipientDirection Direction { get; set; }
@@ -224,10 +252,12 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
     }
     public partial class GetInboundHieReferralRecipientsRequest : IUserContextEnforceable
     {
+        public int ExternalSystemId { get; set; }
         public UserContextDto UserContext { get; set; }
     }
     public partial class GetOutboundHieReferralRecipientsRequest : IUserContextEnforceable
     {
+        public int ExternalSystemId { get; set; }
         public UserContextDto UserContext { get; set; }
     }
 }
@@ -239,6 +269,9 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
     {
         public string Directory { get; set; }
         public bool DisableLogEncryption { get; set; }
+        public GalraNo.Hie.Configuration.ConfigSections.LogFileSize LogFileSize { get; set; }
+        public GalraNo.Hie.Configuration.ConfigSections.LogCleanFrequency CleaningFrequency { get; set; }
+        public bool LogVerbose { get; set; }
     }
 }
 
@@ -246,3 +279,24 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts { internal
 namespace GalraNo.Hie.Gateway.Contracts.DataContracts { internal static class NamespaceMarker { } }
 namespace GalraNo.Hie.Gateway.Contracts.FileSystem { internal static class NamespaceMarker { } }
 namespace GalraNo.Hie.Gateway.Contracts.Windows { internal static class NamespaceMarker { } }
+
+namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ExternalSystem
+{
+    /// <summary>The external system's stored key: its check value, the encrypted key and its IV.</summary>
+    public class ExternalSystemAuthDto
+    {
+        public string CrcValue { get; set; }
+        public string EncryptedSKeyValue { get; set; }
+        public string IV { get; set; }
+    }
+
+    public class ExternalSystemBaseTypeDto
+    {
+        public int VendorTypeId { get; set; }
+        public int ExternalSystemBaseTypeId { get; set; }
+    }
+
+    public class ExternalSystemContactInformationDto
+    {
+    }
+}

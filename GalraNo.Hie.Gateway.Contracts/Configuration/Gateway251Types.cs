@@ -39,8 +39,11 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
         public InboundServiceInfrastructure InboundServiceInfrastructure { get; set; }
     }
 
-    public class InboundServiceInfrastructure
+    /// <summary>What an inbound (XDR) document is handed to: the gateway's services or the patient portal (Backflip).</summary>
+    public enum InboundServiceInfrastructure
     {
+        Service,
+        Backflip
     }
 
     public class PdqSupplier
@@ -54,10 +57,16 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Xds
 {
     public partial class Xds
     {
+        public bool AddExternalId { get; set; }
+        public bool CheckConsent { get; set; }
         public Mdn Mdn { get; set; }
     }
 
     public partial class Mdn
     {
+        public string MDNAgentName { get; set; }
+        public Uri AcksToUri { get; set; }
+        public GalraNo.Hie.Configuration.ConfigSections.SecurityElement Security { get; set; }
+        public Uri MDNUri { get; set; }
     }
 }

@@ -27,6 +27,9 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
     /// </summary>
     public partial class Rhio
     {
+        public MirthHpd MirthHpd { get; set; }
+        public GalraNo.Hie.Gateway.Contracts.Configuration.Hpd.Hpd Hpd { get; set; }
+        public bool DisableLogEncryption { get; set; }
         public Rhio()
         {
         }
@@ -61,5 +64,18 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
         public ContentGeneration Content { get; set; }
 
         public Audit Audit { get; set; }
+    }
+
+    /// <summary>A RHIO's provider directory search through Mirth: the channel's address and the directories searched.</summary>
+    public class MirthHpd
+    {
+        public System.Uri MirthUrl { get; set; }
+        public bool HpdEnabled { get; set; }
+        public List<HpdDirectory> HpdDirectories { get; set; }
+    }
+
+    public class HpdDirectory
+    {
+        public string Id { get; set; }
     }
 }

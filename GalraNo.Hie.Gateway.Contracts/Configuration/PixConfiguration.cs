@@ -25,6 +25,16 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Pix
         v2005
     }
 
+    /// <summary>The HL7 v2 dialect a RHIO's PIX/PDQ partner speaks; the message mappers branch on it.</summary>
+    public enum Hl7V2SubVersion
+    {
+        // Values the gateway names that no source gives; only their uniqueness matters.
+        Hl7,
+        Ver23,
+        Version2_4,
+        V2A
+    }
+
     /// <summary>The ADT event a patient registration sends.</summary>
     public enum AdtEventType
     {
@@ -42,6 +52,7 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Pix
 
     public partial class PixV2
     {
+        public Hl7V2SubVersion Hl7V2SubVersion { get; set; }
         public string ProcessorType { get; set; }
 
         public bool UseAudit { get; set; }

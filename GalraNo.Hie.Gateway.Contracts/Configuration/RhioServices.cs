@@ -40,6 +40,8 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
     /// <summary>The Rosetta agents that build and import a RHIO's documents, and the account they run under.</summary>
     public partial class ContentGeneration
     {
+        public string QueryDemographicsAgentName { get; set; }
+        public string HIEOnDemandRegistrationExportAgentName { get; set; }
         public string FormattingAgent { get; set; }
 
         public bool EnableImpersonation { get; set; }
@@ -58,6 +60,7 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
     /// <summary>Where a RHIO's audit messages go.</summary>
     public partial class Audit
     {
+        public bool EnabledAdvanceAudit { get; set; }
         public bool Enabled { get; set; }
 
         public TransportElement Transport { get; set; }
@@ -82,6 +85,10 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
     /// <summary>The gateway's XDS recipient settings.</summary>
     public partial class XdsRecipient
     {
+        public bool UseAudit { get; set; }
+        public bool RetrieveDocumentPropertiesFromCdaHeader { get; set; }
+        public bool RetrieveDemographicsFromCCdaContent { get; set; }
+        public System.Collections.Generic.List<string> InvalidFormatCodesForRemoval { get; set; }
     }
 }
 
@@ -91,6 +98,29 @@ namespace GalraNo.Hie.Gateway.Contracts
     [DataContract]
     public partial class CodeDto
     {
+        public CodeDto()
+        {
+        }
+
+        public CodeDto(string displayName, string code, string codingScheme)
+            : this(displayName, code, codingScheme, null)
+        {
+        }
+
+        /// <summary>A code with its display name and its coding scheme (the scheme's OID and name).</summary>
+        public CodeDto(string displayName, string code, string codingScheme, string codingSchemeName)
+        {
+            DisplayName = displayName;
+            Code = code;
+            CodingScheme = codingScheme;
+            CodingSchemeName = codingSchemeName;
+        }
+
+        [DataMember]
+        public string CodingScheme { get; set; }
+
+        [DataMember]
+        public string CodingSchemeName { get; set; }
         [DataMember]
         public string Code { get; set; }
 

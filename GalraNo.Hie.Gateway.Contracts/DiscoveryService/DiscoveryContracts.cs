@@ -87,7 +87,17 @@ namespace GalraNo.Hie.Gateway.Contracts.DiscoveryService.DataContracts
         [EnumMember] Xdr,
         [EnumMember] Patient,
         [EnumMember] MirthProxy,
-        [EnumMember] EMPI
+        [EnumMember] EMPI,
+
+        // The gateway's discovery service names its services by their class names: the same
+        // services as above under other names (not data members, so the wire keeps the names
+        // above), and two that only it lists.
+        AtnaAuditClientService = Audit,
+        XdsService = Xds,
+        PatientService = Patient,
+        MirthProxyService = MirthProxy,
+        [EnumMember] HpdService = 100,
+        [EnumMember] SequenceAcknowledgementService = 101
     }
 
     /// <summary>Where one of the gateway's services listens.</summary>

@@ -32,6 +32,17 @@ namespace GalraNo.Hie.Gateway.Contracts.PatientServices.DataContracts
     [DataContract]
     public class PatientFilter
     {
+        public string EmailAddress { get; set; }
+        public string MobilePhone { get; set; }
+        public string WorkExtension { get; set; }
+        public string WorkPhone { get; set; }
+        public string SecondHomePhone { get; set; }
+        public string HomePhone { get; set; }
+        public string MothersMaidenName { get; set; }
+        public AddressDto Address { get; set; }
+        public string SSN { get; set; }
+        public DateTime Birthday { get; set; }
+        public string MiddleName { get; set; }
         [DataMember]
         public string LastName { get; set; }
 
@@ -61,6 +72,7 @@ namespace GalraNo.Hie.Gateway.Contracts.PatientServices.DataContracts
     [DataContract]
     public class CreatePatientRequest : IUserContextEnforceable
     {
+        public string MessageIdOverride { get; set; }
         [DataMember]
         public UserContextDto UserContext { get; set; }
 
@@ -115,6 +127,8 @@ namespace GalraNo.Hie.Gateway.Contracts.PatientServices.DataContracts
     [DataContract]
     public class Patient
     {
+        public string InternalIdDropped { get; set; }
+        public string Alias { get; set; }
         [DataMember]
         public string ExternalId { get; set; }
 

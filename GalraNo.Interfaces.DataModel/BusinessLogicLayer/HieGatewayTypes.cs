@@ -12,11 +12,7 @@ namespace GalraNo.Interfaces.BusinessLogicLayer
     {
     }
 
-    public class HieOnDemandDocumentRegistrationBo
-    {
-    }
-
-    /// <summary>An agent's business logic layer, started before its transport's messages come in and stopped after.</summary>
+    /// <summary>An agent's business logic: started with its agent, stopped with it.</summary>
     public interface IBusinessLogicLayer
     {
         void Start();
@@ -32,7 +28,7 @@ namespace GalraNo.Interfaces.BusinessLogicLayer
         event EventHandler<EventArgs> OnBatchComplete;
     }
 
-    /// <summary>The queue entry that has become available.</summary>
+    /// <summary>A queue entry ready for an export agent.</summary>
     public class QueueEntryEventArgs : EventArgs
     {
         public QueueEntryEventArgs(GalraNo.Interfaces.DataModel.QueueEntry queueEntry)
@@ -43,4 +39,20 @@ namespace GalraNo.Interfaces.BusinessLogicLayer
         public GalraNo.Interfaces.DataModel.QueueEntry QueueEntry { get; private set; }
     }
 
+    /// <summary>Raised where one document id has more than one on-demand registration.</summary>
+    public class MultipleOnDemandRegistrationException : System.Exception
+    {
+        public MultipleOnDemandRegistrationException(string message)
+            : base(message)
+        {
+        }
+    }
+}
+
+namespace GalraNo.Interfaces.Common
+{
+    /// <summary>The on-demand document registration an export agent made.</summary>
+    public class HieOnDemandDocumentRegistrationBo
+    {
+    }
 }

@@ -6,6 +6,8 @@ namespace GalraNo.Interfaces.Common
 {
     public class CodingSystemCode
     {
+        public string DisplayName { get; set; }
+        public string Code { get; set; }
         public CodingSystem CodingSystem { get; set; }
     }
 

@@ -10,14 +10,15 @@ namespace GalraNo.Interfaces.TransportLayer
 
     public interface ITransportFactory
     {
+        ITransportProvider CreateTransportProvider(TransportProviderDto transportProviderDto);
     }
 
     /// <summary>A transport that also carries the registration of an on-demand document.</summary>
     public interface ITransportForDocumentRegistration : ITransportProvider
     {
-        GalraNo.Interfaces.BusinessLogicLayer.HieOnDemandDocumentRegistrationBo HieOnDemandDocumentRegistration { get; }
+        GalraNo.Interfaces.Common.HieOnDemandDocumentRegistrationBo HieOnDemandDocumentRegistration { get; }
 
-        void Send(GalraNo.Interfaces.BusinessLogicLayer.HieOnDemandDocumentRegistrationBo hieOnDemandDocumentRegistrationBo);
+        void Send(GalraNo.Interfaces.Common.HieOnDemandDocumentRegistrationBo hieOnDemandDocumentRegistrationBo);
     }
 
     /// <summary>An agent's transport: raises OnReceive with each message it receives; sends, commits and is started and stopped.</summary>
@@ -53,8 +54,18 @@ namespace GalraNo.Interfaces.TransportLayer
         string Send(string message, List<HttpAttachment> attachments);
     }
 
-    public class MessageParsedEventArgs
+    /// <summary>A message an import agent parsed into iREM, with the iREM response made for it.</summary>
+    public class MessageParsedEventArgs : EventArgs
     {
+        public MessageParsedEventArgs(GalraNo.Interfaces.Common.EZiREM internalMessage, GalraNo.Interfaces.Common.EZiREM internalResponse)
+        {
+            InternalMessage = internalMessage;
+            InternalResponse = internalResponse;
+        }
+
+        public GalraNo.Interfaces.Common.EZiREM InternalMessage { get; private set; }
+
+        public GalraNo.Interfaces.Common.EZiREM InternalResponse { get; private set; }
     }
 
     public class ProviderEventArgs : EventArgs
@@ -92,8 +103,12 @@ namespace GalraNo.Interfaces.TransportLayer
         public bool BypassThumbprintValidation { get; set; }
     }
 
+    /// <summary>The transports an audit repository is reached by: syslog over UDP (RFC 5426), over TCP/TLS (RFC 5425), or MLLP framing.</summary>
     public enum TransportType
     {
+        UdpClient,
+        TcpClientRfc5425,
+        TcpClientMllp
     }
 
 }

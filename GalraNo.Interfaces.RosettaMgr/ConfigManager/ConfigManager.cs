@@ -214,6 +214,7 @@ namespace GalraNo.Interfaces.RosettaMgr
             public DatabaseInfo(string connectionString)
                 : this()
             {
+                this.connectionString = connectionString;
                 foreach (string pair in (connectionString ?? string.Empty).Split(';'))
                 {
                     int eq = pair.IndexOf('=');
@@ -230,6 +231,27 @@ namespace GalraNo.Interfaces.RosettaMgr
                     }
                 }
             }
+
+            /// <summary>
+            /// The connection string this was made from (rebuilt from the parts where it was made
+            /// from them).
+            /// </summary>
+            public string ConnectionString
+            {
+                get
+                {
+                    if (connectionString != null) return connectionString;
+                    var builder = new System.Text.StringBuilder();
+                    if (!string.IsNullOrEmpty(DSN)) builder.Append("DSN=").Append(DSN).Append(';');
+                    if (!string.IsNullOrEmpty(Server)) builder.Append("Data Source=").Append(Server).Append(';');
+                    if (!string.IsNullOrEmpty(DatabaseName)) builder.Append("Initial Catalog=").Append(DatabaseName).Append(';');
+                    if (!string.IsNullOrEmpty(UserID)) builder.Append("User ID=").Append(UserID).Append(';');
+                    if (!string.IsNullOrEmpty(Password)) builder.Append("Password=").Append(Password).Append(';');
+                    return builder.ToString();
+                }
+            }
+
+            private readonly string connectionString;
 
             public string DSN { get; set; }
             public string UserID { get; set; }

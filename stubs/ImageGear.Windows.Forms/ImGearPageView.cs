@@ -1,6 +1,9 @@
 // Stand-in for the imaging toolkit's Windows Forms page viewer (ImageGear.Windows.Forms.ImGearPageView),
 // which no registry serves. Holds the page and display it is given; as a renderer it is not rebuilt, so it
-// draws no page. The designer's scrolling settings are kept as plain values.
+// draws no page. After each paint it raises its after-draw event and calls the painters registered with it,
+// as the annotation forms (052/074) and the scanner (025) use them. It is the scrollable view that the
+// core's display converts coordinates against: it has no scroll bars, so its scroll position stays at 0.
+// The designer's scrolling settings are kept as plain values.
 using System;
 using System.Drawing;
 using System.Windows.Forms;
@@ -9,9 +12,12 @@ using ImageGear.Display;
 
 namespace ImageGear.Windows.Forms
 {
-    public class ImGearPageView : Control
+    public class ImGearPageView : Control, IImGearScrollableView
     {
+        public delegate void AfterDraw(Graphics gr);
+
         private ImGearPage page;
+        private AfterDraw afterDraw;
 
         public ImGearPageView()
         {
@@ -32,5 +38,70 @@ namespace ImageGear.Windows.Forms
         public bool UseConfiguredScrollbarIncrements { get; set; }
         public EventHandler NotifyPageDown { get; set; }
         public EventHandler NotifyPageUp { get; set; }
+
+        public event EventHandler<ImGearAfterDrawEventArgs> AfterDrawEvent;
+
+        public event ScrollEventHandler Scroll;
+
+        public void RegisterAfterDraw(AfterDraw painter)
+        {
+            afterDraw = painter;
+            Invalidate();
+        }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (AfterDrawEvent != null)
+                AfterDrawEvent(this, new ImGearAfterDrawEventArgs(e.Graphics));
+            if (afterDraw != null)
+                afterDraw(e.Graphics);
+        }
+
+        void IImGearScrollableView.GetScrollParams(ImGearScrollBarType scrollBarType, ref ImGearScrollInfo scrollInfo)
+        {
+        }
+
+        void IImGearScrollableView.SetScrollParams(ImGearScrollBarType scrollBarType, ImGearScrollInfo scrollInfo, bool redraw)
+        {
+        }
+
+        bool IImGearScrollableView.IsScrollBarVisible(ImGearScrollBarType scrollBarType)
+        {
+            return false;
+        }
+
+        void IImGearScrollableView.ShowScrollBar(ImGearScrollBarType scrollBarType, bool state)
+        {
+        }
+
+        void IImGearScrollableView.EnableScrollBar(ImGearScrollBarType scrollBarType, bool state)
+        {
+        }
+
+        bool IImGearScrollableView.IsScrollBarEnabled(ImGearScrollBarType scrollBarType)
+        {
+            return false;
+        }
+
+        ImGearSize IImGearScrollableView.GetScrollBarDimensions(ImGearScrollBarType scrollBarType)
+        {
+            return new ImGearSize();
+        }
+
+        ImGearRectangle IImGearScrollableView.ClientRectangle
+        {
+            get { return new ImGearRectangle(ClientRectangle.X, ClientRectangle.Y, ClientRectangle.Width, ClientRectangle.Height); }
+        }
+    }
+
+    public class ImGearAfterDrawEventArgs : EventArgs
+    {
+        public Graphics graphics;
+
+        public ImGearAfterDrawEventArgs(Graphics graphics)
+        {
+            this.graphics = graphics;
+        }
     }
 }

@@ -36,6 +36,7 @@ namespace GalraNo.Hie.GatewayService.Tests
             public void Warning(string message) { }
             public void Error(string message) { Errors.Add(message); }
             public void Critical(string message) { Errors.Add(message); }
+            public string LoggerName { get { return null; } }
         }
 
         [Fact]

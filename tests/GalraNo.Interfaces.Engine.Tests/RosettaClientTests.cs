@@ -89,6 +89,7 @@ namespace GalraNo.Interfaces.Engine.Tests
             public void Warning(string message) { }
             public void Error(string message) { }
             public void Critical(string message) { }
+            public string LoggerName { get { return null; } }
         }
 
         private static TcpChannel serverChannel;

@@ -31,7 +31,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
             return slots.GetValueListValue(GetSlotName(slotType), valueListValueIndex);
         }
 
-        public static string GetValueListValue(this SlotType1[] slots, XdsDocumentEntryParameterName parameterName, uint valueListValueIndex)
+        public static string GetValueListValue(this SlotType1[] slots, XdsDocumentEntryParameterName parameterName, uint valueListValueIndex = 0)
         {
             return slots.GetValueListValue(GetSlotName(parameterName), valueListValueIndex);
         }

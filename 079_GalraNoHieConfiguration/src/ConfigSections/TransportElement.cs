@@ -20,7 +20,7 @@ namespace GalraNo.Hie.Configuration.ConfigSections
         public int Timeout { get; set; }
 
         [DataMember]
-        public TransportType TransportType { get; set; }
+        public TransportType? TransportType { get; set; }
 
         [DataMember]
         public int NumRetries { get; set; }

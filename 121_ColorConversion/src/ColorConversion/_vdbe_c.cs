@@ -870,6 +870,14 @@ namespace ImageGear.Core
             set { dicomDisplaySettings = value; }
         }
 
+        /// <summary>
+        /// Gives the default DICOM display settings of a page; the DICOM format add-on sets it
+        /// when its ImGearDICOM class is first used.
+        /// </summary>
+        public delegate IImGearDICOMDisplaySettings DefaultDisplaySettingsLookup(ImGearRasterPage page);
+
+        public static DefaultDisplaySettingsLookup GetDefaultDisplaySettings;
+
         public ImGearColorProfile ColorProfile
         {
             get { return colorProfile; }

@@ -4,6 +4,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel
     using System.Collections.Generic;
     using System.Linq;
     using GalraNo.Hie.Core.Extensions;
+    using GalraNo.Hie.Core.Wcf;
     using GalraNo.Hie.Gateway.Behaviors;
     using GalraNo.Hie.Gateway.Contracts;
     using GalraNo.Hie.Gateway.Contracts.AdminChannelService;

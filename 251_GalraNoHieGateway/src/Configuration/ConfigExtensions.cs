@@ -19,12 +19,12 @@ namespace GalraNo.Hie.Gateway.Configuration
         {
             switch (transportType)
             {
-                case TransportType.NtpMsmq:
-                    return Interfaces.TransportLayer.TransportType.NtpMsmq;
-                case TransportType.NtpSslSoap:
-                    return Interfaces.TransportLayer.TransportType.NtpSslSoap;
-                case TransportType.NtpWcf:
-                    return Interfaces.TransportLayer.TransportType.NtpWcf;
+                case TransportType.UdpClient:
+                    return Interfaces.TransportLayer.TransportType.UdpClient;
+                case TransportType.TcpClientRfc5425:
+                    return Interfaces.TransportLayer.TransportType.TcpClientRfc5425;
+                case TransportType.TcpClientMllp:
+                    return Interfaces.TransportLayer.TransportType.TcpClientMllp;
                 default:
                     throw new ArgumentOutOfRangeException("transportType");
             }

@@ -14,14 +14,26 @@ namespace GalraNo.Hie.Gateway.Db
 
     public class CrrReportCode
     {
+        public string Deleted { get; set; }
+        public string ConceptName { get; set; }
+        public string ConceptCode { get; set; }
+        public string CodeSystemOid { get; set; }
+        public string CodeSystemName { get; set; }
     }
 
     public class EnterprisePref
     {
+        public string EnterpriseId { get; set; }
+        public string EnterpriseChartInd { get; set; }
     }
 
     public class HieSubmissionSet
     {
+        public Guid InternalId { get; set; }
+        public DateTime Created { get; set; }
+        public string EnterpriseId { get; set; }
+        public string PracticeId { get; set; }
+        public string ExternalId { get; set; }
     }
 
     public class IntrfOrderXref
@@ -41,6 +53,8 @@ namespace GalraNo.Hie.Gateway.Db
 
     public class MsgContent
     {
+        public Guid PackageId { get; set; }
+        public Guid MsgContentSourceId { get; set; }
         public DateTime CreationTime { get; set; }
         public string MsgContentSource { get; set; }
         public Guid MsgContentId { get; set; }
@@ -62,9 +76,23 @@ namespace GalraNo.Hie.Gateway.Db
 
     public class OrderTemplate
     {
+        public string ActComments { get; set; }
+        public Guid SeqNo { get; set; }
         public DateTime ModifyTimestamp { get; set; }
         public int ModifiedBy { get; set; }
         public int CcdIndicator { get; set; }
     }
 
+}
+
+namespace GalraNo.Hie.Gateway.Db
+{
+    /// <summary>LINQ to SQL context over the gateway's database (its tables read through GetTable).</summary>
+    public class HieGatewayDatabaseDataContext : System.Data.Linq.DataContext
+    {
+        public HieGatewayDatabaseDataContext(string connection)
+            : base(connection)
+        {
+        }
+    }
 }

@@ -1,3 +1,4 @@
+using GalraNo.Hie.Core.Extensions;
 namespace GalraNo.Hie.Gateway.GalraNoServices
 {
     using System;
@@ -7,7 +8,6 @@ namespace GalraNo.Hie.Gateway.GalraNoServices
     using GalraNo.Core.Extensions;
     using GalraNo.Hie.Configuration.ConfigSections;
     using GalraNo.Hie.Core;
-    using GalraNo.Hie.Core.Extensions;
     using GalraNo.Hie.Gateway.Behaviors;
     using GalraNo.Hie.Gateway.Configuration;
     using GalraNo.Hie.Gateway.Contracts;

@@ -1,5 +1,4 @@
 using System;
-using GalraNo.Core.Extensions;
 using GalraNo.Hie.Audit;
 using GalraNo.Hie.Gateway.Behaviors;
 using GalraNo.Hie.Gateway.Configuration;
@@ -15,6 +14,8 @@ using SearchForProviderRequest = GalraNo.Hie.Gateway.Contracts.HpdServices.DataC
 
 namespace GalraNo.Hie.Gateway.HpdServices
 {
+    using GalraNo.Core.Extensions;
+
     /// <summary>
     /// Each operation catches every exception and returns a Failed response carrying the message,
     /// so callers get status rather than faults.

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
 using GalraNo.Core.Cryptography;
-using GalraNo.Core.Extensions;
 using GalraNo.Core.Logging;
 using GalraNo.Hie.Core.Extensions;
 using GalraNo.Hie.ExternalServiceTypes.Hl7;
@@ -19,6 +18,8 @@ using GalraNo.Hie.Model.PatientServices.Server;
 
 namespace GalraNo.Hie.Gateway.PixManagerServices
 {
+    using GalraNo.Core.Extensions;
+
     /// <summary>
     /// Enumerates the dependencies on an Atna Services and other internal services.
     /// </summary>

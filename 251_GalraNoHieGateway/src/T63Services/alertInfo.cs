@@ -18,3 +18,17 @@ namespace GalraNo.Hie.Gateway.T63Services
         public string description { get; set; }
     }
 }
+
+namespace GalraNo.Hie.Gateway.T63Services
+{
+    /// <summary>An EDXL content object's XML content (EDXL-DE 1.0 xmlContentType): keyed and embedded XML, here CAP alerts.</summary>
+    [System.Xml.Serialization.XmlType(Namespace = "urn:oasis:names:tc:emergency:EDXL:DE:1.0")]
+    public class xmlContentType
+    {
+        [System.Xml.Serialization.XmlElement("keyXMLContent", Order = 0)]
+        public anyXMLType[] keyXMLContent { get; set; }
+
+        [System.Xml.Serialization.XmlElement("embeddedXMLContent", Order = 1)]
+        public anyXMLType[] embeddedXMLContent { get; set; }
+    }
+}

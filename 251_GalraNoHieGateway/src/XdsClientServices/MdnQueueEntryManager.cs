@@ -10,7 +10,7 @@ using GalraNo.Core.Configuration;
 using GalraNo.Interfaces.Common;
 using GalraNo.Interfaces.DataModel;
 using GalraNo.Interfaces.RosettaMgr;
-using GalraNo.Interfaces.RosettaMgr.ConfigManager;
+using static GalraNo.Interfaces.RosettaMgr.ConfigManager;
 using GalraNo.Hie.Core.Extensions;
 using GalraNo.Hie.Gateway.BusinessObjects;
 using AgentBehaviorInfo = GalraNo.Interfaces.Common.AgentBehaviorInfo;

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Globalization;
 using System.Text;
 using System.Xml;
-using GalraNo.Core.Extensions;
 using GalraNo.Core.Xml;
 using GalraNo.Hie.Core;
 using GalraNo.Hie.Core.BusinessObjects;
@@ -19,6 +18,8 @@ using GalraNo.Interfaces.DTL.CDA;
 
 namespace GalraNo.Hie.Gateway.XdsClientServices
 {
+    using GalraNo.Core.Extensions;
+
     public class XdsContentParser : IXdsContentParser
     {
         #region Nested Types

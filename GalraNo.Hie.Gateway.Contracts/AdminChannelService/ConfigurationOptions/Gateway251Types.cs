@@ -11,6 +11,7 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ConfigurationOptions
 
     public class GetBindingTimeoutResponse : MessageResponse<ServiceStatus>
     {
+        public int Timeout { get; set; }
         public GetBindingTimeoutResponse()
         {
         }
@@ -28,6 +29,18 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ConfigurationOptions
 
     public class SaveBindingTimeoutRequest
     {
+        public int Timeout { get; set; }
     }
 
+    /// <summary>One configuration option row: application, instance, key and value.</summary>
+    public class ConfigurationOptionsDto
+    {
+        public string AppName { get; set; }
+        public string InstanceName { get; set; }
+        public string KeyName { get; set; }
+        public string OptionValue { get; set; }
+        public int CreatedBy { get; set; }
+        public int ModifiedBy { get; set; }
+        public DateTime ModifyTimestamp { get; set; }
+    }
 }

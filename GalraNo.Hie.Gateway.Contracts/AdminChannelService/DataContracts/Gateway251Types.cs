@@ -13,10 +13,13 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
 
     public class EnterprisePrefRequest
     {
+        public string PracticeId { get; set; }
     }
 
     public class EnterprisePrefResponse : MessageResponse<ServiceStatus>
     {
+        public bool EnterpriseChartInd { get; set; }
+        public string EnterpriseId { get; set; }
         public EnterprisePrefResponse()
         {
         }
@@ -32,6 +35,7 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
 
     public class GetCertificateResponse : MessageResponse<ServiceStatus>
     {
+        public string CertificateThumbPrint { get; set; }
         public GetCertificateResponse()
         {
         }
@@ -49,7 +53,7 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.DataContracts
     public class UserPermissionRequest : IUserContextEnforceable
     {
         public UserContextDto UserContext { get; set; }
-        public long PermissionPosition { get; set; }
+        public int PermissionPosition { get; set; }
     }
 
 }

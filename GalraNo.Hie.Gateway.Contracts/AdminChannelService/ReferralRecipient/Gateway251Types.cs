@@ -13,6 +13,13 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
 
     public class InboundReferralRecipientInfoDto
     {
+        public string ExternalPractice { get; set; }
+        public string Practice { get; set; }
+        public string ProviderLastName { get; set; }
+        public string ProviderFirstName { get; set; }
+        public HieRecipientTypeDto RecipientType { get; set; }
+        public string EmailAddress { get; set; }
+        public Guid HieRecipientId { get; set; }
     }
 
     public class ProviderMasterDto
@@ -42,8 +49,12 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient
 {
     public class OutboundReferralRecipientInfoDto
     {
+        public string ExternalPractice { get; set; }
         public string Practice { get; set; }
         public string ProviderLastName { get; set; }
         public string ProviderFirstName { get; set; }
+        public GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient.HieRecipientTypeDto RecipientType { get; set; }
+        public string EmailAddress { get; set; }
+        public Guid HieRecipientId { get; set; }
     }
 }

@@ -20,11 +20,13 @@ namespace GalraNo.Hie.Gateway.Contracts.AdminChannelService.XdsCode
 
     public class AffinityDomainCodeRequest
     {
+        public List<string> CodeTypeFilter { get; set; }
         public AffinityDomainCodeDto AffinityDomainCode { get; set; }
     }
 
     public class LoadAffinityDomainCodesRequest
     {
+        public List<AffinityDomainCodeDto> AffinityDomainCodes { get; set; }
     }
 
 }

@@ -30,6 +30,10 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
 
     public class AuditCreatePatientRequest : IUserContextEnforceable
     {
+        public string ReceivingApplication { get; set; }
+        public string ReceivingFacility { get; set; }
+        public string SendingApplication { get; set; }
+        public string SendingFacility { get; set; }
         public UserContextDto UserContext { get; set; }
         public Hl7Version Version { get; set; }
         public string MessageId { get; set; }
@@ -41,6 +45,7 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
 
     public class AuditMediaCreatorRequest : IUserContextEnforceable
     {
+        public string SubmissionSetOid { get; set; }
         public UserContextDto UserContext { get; set; }
         public string ProcessName { get; set; }
         public DomainPatientId DomainPatientId { get; set; }
@@ -50,6 +55,8 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
 
     public class AuditMediaImporterRequest : IUserContextEnforceable
     {
+        public DomainPatientId DomainPatientId { get; set; }
+        public string DestinationUrl { get; set; }
         public UserContextDto UserContext { get; set; }
         public string SubmissionSetOid { get; set; }
         public string ProcessName { get; set; }
@@ -58,6 +65,7 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
 
     public class AuditPatientDemographicsQueryRequest : IUserContextEnforceable
     {
+        public List<string> PatientIdList { get; set; }
         public string ReceivingApplication { get; set; }
         public string ReceivingFacility { get; set; }
         public string SendingApplication { get; set; }
@@ -85,6 +93,10 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
 
     public class AuditPublishDocumentRequest : IUserContextEnforceable
     {
+        public string SubmissionSetOid { get; set; }
+        public DomainPatientId DomainPatientId { get; set; }
+        public string DestinationUrl { get; set; }
+        public string ProcessName { get; set; }
         public UserContextDto UserContext { get; set; }
         public IEnumerable<string> DocumentIdList { get; set; }
         public bool Success { get; set; }
@@ -93,6 +105,8 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
 
     public class AuditQueryForDocumentsRequest : IUserContextEnforceable
     {
+        public string AdhocQueryRequest { get; set; }
+        public DomainPatientId DomainPatientId { get; set; }
         public UserContextDto UserContext { get; set; }
         public string StoredQueryId { get; set; }
         public string DestinationUrl { get; set; }
@@ -103,11 +117,19 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
 
     public class AuditRegisterOnDemandDocumentRequest : IUserContextEnforceable
     {
+        public string SubmissionSetOid { get; set; }
+        public DomainPatientId DomainPatientId { get; set; }
+        public string DestinationUrl { get; set; }
+        public string ProcessName { get; set; }
+        public bool Success { get; set; }
         public UserContextDto UserContext { get; set; }
     }
 
     public class AuditRepositoryPublishDocumentRequest : IUserContextEnforceable
     {
+        public DomainPatientId DomainPatientId { get; set; }
+        public AuditParticipant Destination { get; set; }
+        public AuditParticipant Source { get; set; }
         public UserContextDto UserContext { get; set; }
         public IEnumerable<string> DocumentIdList { get; set; }
         public string SubmissionSetOid { get; set; }
@@ -117,6 +139,9 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
 
     public class AuditRetrieveDocumentSetRequest : IUserContextEnforceable
     {
+        public string RepositoryUniqueId { get; set; }
+        public string HomeCommunityId { get; set; }
+        public DomainPatientId DomainPatientId { get; set; }
         public UserContextDto UserContext { get; set; }
         public IEnumerable<string> DocumentIdList { get; set; }
         public string DestinationUrl { get; set; }
@@ -126,6 +151,11 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
 
     public class AuditUpdateDocumentSetRequest : IUserContextEnforceable
     {
+        public string SubmissionSetOid { get; set; }
+        public DomainPatientId DomainPatientId { get; set; }
+        public string DestinationUrl { get; set; }
+        public string ProcessName { get; set; }
+        public bool Success { get; set; }
         public UserContextDto UserContext { get; set; }
     }
 
@@ -144,4 +174,10 @@ namespace GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts
         public bool Success { get; set; }
     }
 
+    /// <summary>One end of an audited transfer: the user (or address) and the IP it came from or went to.</summary>
+    public class AuditParticipant
+    {
+        public string UserId { get; set; }
+        public string Ip { get; set; }
+    }
 }

@@ -42,6 +42,8 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class FindCodesRequestDto
     {
+        public Dictionary<CodeType, string> GalraNoCodes { get; set; }
+        public UserContextDto UserContext { get; set; }
     }
 
     public class FindCodesResponseDto
@@ -67,7 +69,7 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
         public string HomePhone { get; set; }
         public string Ssn { get; set; }
         public string GenderCode { get; set; }
-        public string RequestedDomainIds { get; set; }
+        public List<AssigningAuthorityDto> RequestedDomainIds { get; set; }
         public AddressDto Address { get; set; }
         public string DateOfBirth { get; set; }
         public int InitialQuantity { get; set; }
@@ -91,6 +93,7 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class GenerateContentRequest : IUserContextEnforceable
     {
+        public bool IncludeSensitiveData { get; set; }
         public Guid ClinicalId { get; set; }
         public UserContextDto UserContext { get; set; }
         public Guid PersonId { get; set; }
@@ -98,19 +101,27 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
         public GeneratedContentType ContentType { get; set; }
     }
 
-    public class GenerateContentResponse : MessageResponse<ServiceStatus>
+    public class GenerateContentResponse : MessageResponse<ServiceStatus, GeneratedContentResponseDto>
     {
         public GenerateContentResponse()
         {
         }
-        public GenerateContentResponse(ServiceStatus status)
-            : base(status)
+        public GenerateContentResponse(ServiceStatus status, GeneratedContentResponseDto value)
+            : base(status, value)
         {
         }
         public GenerateContentResponse(ServiceStatus status, string message)
             : base(status, message)
         {
         }
+    }
+
+    /// <summary>The document the formatting agent made, with the interface and profile it was made for.</summary>
+    public class GeneratedContentResponseDto
+    {
+        public string Document { get; set; }
+        public Guid InterfaceId { get; set; }
+        public string Profile { get; set; }
     }
 
     public enum GeneratedContentType
@@ -130,6 +141,7 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class GetDeliveryHieStatusResponse : MessageResponse<ServiceStatus>
     {
+        public MdnStatus MdnStatus { get; set; }
         public GetDeliveryHieStatusResponse()
         {
         }
@@ -174,6 +186,9 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class GetOnDemandDocumentResponse : MessageResponse<ServiceStatus>
     {
+        public string DocumentUuid { get; set; }
+        public string DocumentUniqueId { get; set; }
+        public byte[] DocumentContent { get; set; }
         public GetOnDemandDocumentResponse()
         {
         }
@@ -196,6 +211,8 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class HieDocument
     {
+        public bool IsInternal { get; set; }
+        public DateTime? CreationDate { get; set; }
         public byte[] OptionalStyleSheetContent { get; set; }
         public string ProviderId { get; set; }
         public byte[] Content { get; set; }
@@ -217,6 +234,7 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class HieDocumentExistsRequest : IUserContextEnforceable
     {
+        public byte[] Contents { get; set; }
         public UserContextDto UserContext { get; set; }
         public Guid PersonId { get; set; }
     }
@@ -243,11 +261,20 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
         Xdr,
         Xdm,
         File,
-        OnDemand
+        OnDemand,
+
+        // A value the gateway names that no source gives; only its uniqueness matters.
+        Hie
     }
 
     public class HieTransactionAuditRequestDto
     {
+        public string Status { get; set; }
+        public Guid PersonId { get; set; }
+        public int Count { get; set; }
+        public string Comments { get; set; }
+        public string Type { get; set; }
+        public UserContextDto UserContext { get; set; }
     }
 
     public enum MdnStatus
@@ -311,6 +338,13 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class OutboundReferralRecipientInfoDto
     {
+        public string ExternalPractice { get; set; }
+        public string Practice { get; set; }
+        public string ProviderLastName { get; set; }
+        public string ProviderFirstName { get; set; }
+        public GalraNo.Hie.Gateway.Contracts.AdminChannelService.ReferralRecipient.HieRecipientTypeDto RecipientType { get; set; }
+        public string EmailAddress { get; set; }
+        public Guid HieRecipientId { get; set; }
     }
 
     public class PatientConsentedForAnyPracticeRequest : IUserContextEnforceable
@@ -323,6 +357,8 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class PatientConsentedRequest : IUserContextEnforceable
     {
+        public Guid PersonId { get; set; }
+        public HieConsentType ConsentType { get; set; }
         public UserContextDto UserContext { get; set; }
     }
 
@@ -397,6 +433,7 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class SetDeliveryHieDocumentStatusRequest : IUserContextEnforceable
     {
+        public bool SetFailedIfSucessNotKnown { get; set; }
         public UserContextDto UserContext { get; set; }
         public string Comments { get; set; }
         public MdnStatus MdnStatus { get; set; }
@@ -421,6 +458,7 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class SetTemplateReferralCrossReferenceIdRequest : IUserContextEnforceable
     {
+        public Guid OrderId { get; set; }
         public UserContextDto UserContext { get; set; }
         public int ExternalSystemId { get; set; }
         public string MessageId { get; set; }
@@ -552,6 +590,8 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
 
     public class WorkflowNotificationDto
     {
+        public Guid PersonId { get; set; }
+        public DateTime DueDate { get; set; }
         public List<XdsClientServices.DataContracts.ProviderDto> ProviderList { get; set; }
         public string Description { get; set; }
         public string Subject { get; set; }
@@ -559,4 +599,15 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
         public string ExceptionMessage { get; set; }
     }
 
+}
+
+namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts
+{
+    /// <summary>A patient id domain asked for: its name, OID and OID type.</summary>
+    public class AssigningAuthorityDto
+    {
+        public string Name { get; set; }
+        public string Oid { get; set; }
+        public string Type { get; set; }
+    }
 }

@@ -56,12 +56,14 @@ namespace GalraNo.Hie.Gateway.Contracts.GalraNoServices.ServiceContracts
 
     public class GetOutboundDetailsFromEmailRequest : IUserContextEnforceable
     {
+        public string Email { get; set; }
         public UserContextDto UserContext { get; set; }
         public int ExternalSystemId { get; set; }
     }
 
     public class GetOutboundDetailsFromEmailResponse : MessageResponse<ServiceStatus>
     {
+        public GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts.OutboundReferralRecipientInfoDto OutboundReferralRecipientInfoDto { get; set; }
         public GetOutboundDetailsFromEmailResponse()
         {
         }

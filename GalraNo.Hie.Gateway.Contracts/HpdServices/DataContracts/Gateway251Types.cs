@@ -7,6 +7,8 @@ namespace GalraNo.Hie.Gateway.Contracts.HpdServices.DataContracts
 {
     public class Address
     {
+        public string ZipCode { get; set; }
+        public string AddressLine { get; set; }
         public string Country { get; set; }
         public string StreetNumber { get; set; }
         public string PostalCode { get; set; }
@@ -34,10 +36,22 @@ namespace GalraNo.Hie.Gateway.Contracts.HpdServices.DataContracts
 
     public class HpdElectronicServiceInfo
     {
+        public string[] ContentProfiles { get; set; }
+        public HpdIntegrationProfile IntegrationProfile { get; set; }
+        public string ServiceAddress { get; set; }
+        public string ServiceId { get; set; }
     }
 
     public class HpdEntity
     {
+        /// <summary>The entry as the kind of entry it is (a provider or an organization).</summary>
+        public T As<T>() where T : HpdEntity
+        {
+            return (T)this;
+        }
+
+        public string Speciality { get; set; }
+        public Address Address { get; set; }
         public string DistinguishedName { get; set; }
     }
 
@@ -71,12 +85,16 @@ namespace GalraNo.Hie.Gateway.Contracts.HpdServices.DataContracts
         Undefined
     }
 
-    public class HpdOrganization
+    public class HpdOrganization : HpdEntity
     {
+        public string Name { get; set; }
     }
 
-    public class HpdProvider
+    public class HpdProvider : HpdEntity
     {
+        public List<HpdRelatedEntity<HpdOrganization>> RelatedOrganizations { get; set; }
+        public string FirstName { get; set; }
+        public string LastName { get; set; }
     }
 
     public class HpdSearchResponse : MessageResponse<ServiceStatus, IList<HpdEntity>>
@@ -117,4 +135,10 @@ namespace GalraNo.Hie.Gateway.Contracts.HpdServices.DataContracts
         public string LastName { get; set; }
     }
 
+    /// <summary>An entry related to a provider, with the electronic services the relationship offers.</summary>
+    public class HpdRelatedEntity<T> where T : HpdEntity
+    {
+        public T HpdEntity { get; set; }
+        public IList<HpdElectronicServiceInfo> ServiceInfo { get; set; }
+    }
 }

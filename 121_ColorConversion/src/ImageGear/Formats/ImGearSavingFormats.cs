@@ -18,5 +18,7 @@ namespace ImageGear.Formats
         // pages in the vector drawing format.
         TIF_PACKBITS = (int)ImGearFormats.TIF | ((int)ImGearCompressions.PACKED_BITS << 16),
         IG_IO_IGA = (int)ImGearFormats.IG_IO_IGA | ((int)ImGearCompressions.AUTO << 16),
+        // Named by the DICOM add-on (093): a presentation state is saved as an uncompressed DICOM file.
+        DICOM = (int)ImGearFormats.DICOM | ((int)ImGearCompressions.NONE << 16),
     }
 }

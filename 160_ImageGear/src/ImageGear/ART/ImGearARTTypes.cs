@@ -738,6 +738,9 @@ namespace ImageGear.ART
 	{
 		LINE = 0,
 		TRIANGLE = 1,
+		// Named by the DICOM add-on (093) for a callout whose anchor is not shown: the callout
+		// draws no shape. A new value; no source gives one.
+		Invisible = 2,
 	}
 
 	public enum ImGearARTCoordinatesType : int
@@ -827,6 +830,9 @@ namespace ImageGear.ART
 		POLYGON = 604,
 		TEXT = 605,
 		IMAGE = 606,
+		// The 3-D image mark that the annotation forms' run processor (074) names; no part holds its class.
+		// A new value: only uniqueness matters.
+		Image3D = 700,
 	}
 
 	/// <summary>

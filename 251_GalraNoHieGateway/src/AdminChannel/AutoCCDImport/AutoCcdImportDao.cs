@@ -9,7 +9,7 @@ using System.Transactions;
 
 namespace GalraNo.Hie.Gateway.AdminChannel.AutoCcdImport
 {
-    public class AutoCcdImportDao
+    public partial class AutoCcdImportDao
     {
         private readonly DbConfigSection config;
         public AutoCcdImportDao(DbConfigSection config) { this.config = config; }

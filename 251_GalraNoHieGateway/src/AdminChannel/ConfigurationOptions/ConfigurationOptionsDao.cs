@@ -14,7 +14,7 @@ using DbConfigSection = GalraNo.Hie.Configuration.ConfigSections.DbConfigSection
 
 namespace GalraNo.Hie.Gateway.AdminChannel.ConfigurationOptions
 {
-    public class ConfigurationOptionsDao
+    public partial class ConfigurationOptionsDao
     {
         private readonly DbConfigSection config;
         public ConfigurationOptionsDao(DbConfigSection config) { this.config = config; }

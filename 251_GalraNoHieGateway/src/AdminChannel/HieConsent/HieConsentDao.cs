@@ -13,7 +13,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel.HieConsent
     /// Every write opens its own TransactionScope and only calls Complete at the end, so a failure
     /// partway rolls back the rule and all its details together.
     /// </summary>
-    public class HieConsentDao
+    public partial class HieConsentDao
     {
         private readonly DbConfigSection config;
 

@@ -87,6 +87,12 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits
 
         #region Methods
 
+        /// <summary>The web.config (the form the v5.6 units call).</summary>
+        protected DocumentWithMetadata GetConfig(List<DocumentWithMetadata> documents)
+        {
+            return GetConfig(documents, VersionedDocumentType.WebConfig);
+        }
+
         protected DocumentWithMetadata GetConfig(
             List<DocumentWithMetadata> documents,
             VersionedDocumentType type)

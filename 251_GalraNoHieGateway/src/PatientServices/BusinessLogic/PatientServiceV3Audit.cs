@@ -4,7 +4,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 
-using GalraNo.Core.Extensions;
 using GalraNo.Core.Logging;
 
 using GalraNo.Hie.Core.Extensions;
@@ -21,6 +20,8 @@ using GalraNo.Hie.ExternalServiceTypes;
 
 namespace GalraNo.Hie.Gateway.PatientServices.BusinessLogic
 {
+    using GalraNo.Core.Extensions;
+
     /// <summary>
     /// Sends an audit record for each patient demographics query; any failure is logged and never
     /// reaches the caller.

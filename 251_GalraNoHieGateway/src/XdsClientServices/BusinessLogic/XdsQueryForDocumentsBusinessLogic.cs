@@ -1,3 +1,4 @@
+using GalraNo.Hie.Core.Extensions;
 namespace GalraNo.Hie.Gateway.XdsClientServices.BusinessLogic
 {
     using System;
@@ -6,7 +7,6 @@ namespace GalraNo.Hie.Gateway.XdsClientServices.BusinessLogic
     using System.ServiceModel.Description;
     using Core;
     using Core.BusinessObjects;
-    using Core.Extensions;
     using Core.Wcf.Behaviors;
     using Model.Entities;
     using BusinessObjects;

@@ -10,6 +10,8 @@ using GalraNo.Hie.Xds.Core.BusinessLayer;
 
 namespace GalraNo.Hie.Gateway.XdsClientServices.Xdm
 {
+    using GalraNo.Core.Extensions;
+
 	/// <summary>
 	/// Builds the XDM directory tree: README.TXT and INDEX.HTM at the root, and IHE_XDM/SUBSET01
 	/// with the metadata, the documents and the optional style sheet. Holds the submission set in a

@@ -150,7 +150,7 @@ namespace GalraNo.Hie.Gateway.XdsRegistry.BL
 
             // The configured transport type is mapped by name, so both enums must share member
             // names.
-            var transportType = auditConfig.Transport.TransportType.ToString().EnumParse<TransportType>();
+            var transportType = auditConfig.Transport.TransportType.ToString().EnumParse<Interfaces.TransportLayer.TransportType>();
 
             var tp = new TransportProviderDto(transportType)
             {

@@ -5,6 +5,7 @@ using ImageGear.Core;
 using ImageGear.Display;
 using ImageGear.ART;
 using ImageGear.Processing;
+using App.Metadata;
 
 namespace ImageGear.Formats.DICOM
 {
@@ -65,7 +66,7 @@ namespace ImageGear.Formats.DICOM
         public static IImGearFormat CreateDICOMFormat()
         {
             //Check the ImageGear license for the DICOM Toolkit module.
-            ImGearLicense.LicenseCheck(ImGearLicense.LicenseSubmoduleCodes.DICOM, "DICOM");
+            ImGearLicense.RequireFeature(ImGearLicenseFeature.MED, "DICOM");
             return ImGearDICOMFormat.Create();
         }
 
@@ -182,20 +183,20 @@ namespace ImageGear.Formats.DICOM
                 flipped = true;
             }
 
-            ImGearOrientationModes orientation = ImGearOrientationModes.TopLeft;
+            ImGearOrientationModes orientation = ImGearOrientationModes.TOP_LEFT;
             switch (rotation)
             {
                 case 90:
-                    orientation = flipped ? ImGearOrientationModes.LeftTop : ImGearOrientationModes.RightTop;
+                    orientation = flipped ? ImGearOrientationModes.LEFT_TOP : ImGearOrientationModes.RIGHT_TOP;
                     break;
                 case 180:
-                    orientation = flipped ? ImGearOrientationModes.BottomLeft : ImGearOrientationModes.BottomRight;
+                    orientation = flipped ? ImGearOrientationModes.BOTTOM_LEFT : ImGearOrientationModes.BOTTOM_RIGHT;
                     break;
                 case 270:
-                    orientation = flipped ? ImGearOrientationModes.RightBottom : ImGearOrientationModes.LeftBottom;
+                    orientation = flipped ? ImGearOrientationModes.RIGHT_BOTTOM : ImGearOrientationModes.LEFT_BOTTOM;
                     break;
                 case 0:
-                    orientation = flipped ? ImGearOrientationModes.TopRight : ImGearOrientationModes.TopLeft;
+                    orientation = flipped ? ImGearOrientationModes.TOP_RIGHT : ImGearOrientationModes.TOP_LEFT;
                     break;
             }
 
@@ -290,35 +291,35 @@ namespace ImageGear.Formats.DICOM
             ushort rotationType = 0;
             switch (pageDisplay.Orientation.Value)
             {
-                case ImGearOrientationModes.TopRight:
+                case ImGearOrientationModes.TOP_RIGHT:
                     flipType = "Y";
                     rotationType = 0;
                     break;
-                case ImGearOrientationModes.TopLeft:
+                case ImGearOrientationModes.TOP_LEFT:
                     flipType = "N";
                     rotationType = 0;
                     break;
-                case ImGearOrientationModes.LeftTop:
+                case ImGearOrientationModes.LEFT_TOP:
                     flipType = "Y";
                     rotationType = 90;
                     break;
-                case ImGearOrientationModes.RightTop:
+                case ImGearOrientationModes.RIGHT_TOP:
                     flipType = "N";
                     rotationType = 90;
                     break;
-                case ImGearOrientationModes.BottomLeft:
+                case ImGearOrientationModes.BOTTOM_LEFT:
                     flipType = "Y";
                     rotationType = 180;
                     break;
-                case ImGearOrientationModes.BottomRight:
+                case ImGearOrientationModes.BOTTOM_RIGHT:
                     flipType = "N";
                     rotationType = 180;
                     break;
-                case ImGearOrientationModes.RightBottom:
+                case ImGearOrientationModes.RIGHT_BOTTOM:
                     flipType = "Y";
                     rotationType = 270;
                     break;
-                case ImGearOrientationModes.LeftBottom:
+                case ImGearOrientationModes.LEFT_BOTTOM:
                     flipType = "N";
                     rotationType = 270;
                     break;
@@ -475,7 +476,7 @@ namespace ImageGear.Formats.DICOM
             }
             catch (System.IO.FileNotFoundException ex)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.FileDoesNotExist, "Input file name: " + ex.FileName + ".");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Input file name: " + ex.FileName + ".");
             }
             return null;
         }
@@ -489,7 +490,7 @@ namespace ImageGear.Formats.DICOM
             //PR file must be non-empty and must contain image data
             if (!(tmpImage.Metadata.Child != null && tmpImage.Metadata.Child is ImGearMetadataTree))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.UnrecognizedSourceImage, "Input file contains no image data.");
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Input file contains no image data.");
             }
             ImGearMetadataTree rootTree = tmpImage.Metadata.Child as ImGearMetadataTree;
                     
@@ -497,7 +498,7 @@ namespace ImageGear.Formats.DICOM
             ImGearMetadataNode mt = rootTree.Children.LookUp(ImageDataTreeTag);
             if (!(mt != null && mt is ImGearMetadataTree))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.UnrecognizedSourceImage, "Input file contains no image data.");
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Input file contains no image data.");
             }
             ImGearMetadataTree monochromeTree = (ImGearMetadataTree)mt;
             SAC[] sac = ReadShutterColors(monochromeTree);
@@ -798,7 +799,7 @@ namespace ImageGear.Formats.DICOM
             ImGearARTPage AddPage = new ImGearARTPage();
             AddPage.Groups.Add(artPage.Groups[groupCount]);
             groupRasterPage = ImGearART.BurnIn(groupRasterPage, AddPage,
-                ImGearARTBurnInOptions.BurnAsBitmap, null) as ImGearRasterPage;
+                ImGearARTBurnInOptions.ALL, null) as ImGearRasterPage;
 
             SaveOverlayGroupToMonochromeTree(groupRasterPage, monochromeTree, page, groupCount);
         }
@@ -893,12 +894,9 @@ namespace ImageGear.Formats.DICOM
                 }
             }
 
-            ImGearPixelRaster rasterPage = (ImGearPixelRaster)ImGearDIBConversion.ConvertColorSpace(
-                groupRasterPage.DIB,
-                new ImGearColorSpace(ImGearColorSpaceIDs.Mono),
-                new int[] { 1 },
-                ImGearReductionMethods.Mean,
-                null);
+            ImGearRasterProcessing.ConvertColorSpace(groupRasterPage, new ImGearColorSpace(ImGearColorSpaceIDs.I));
+            ImGearRasterProcessing.ChangeChannelDepths(groupRasterPage, new int[] { 1 });
+            RunLengthDib rasterPage = (RunLengthDib)groupRasterPage.DIB;
 
             numberOfRows = ((ushort)rasterPage.Height);
             numberOfCol = ((ushort)rasterPage.Width);
@@ -917,13 +915,13 @@ namespace ImageGear.Formats.DICOM
 
             byte swap_byte = 0;
 
-            int[] scratch = RasterScratch.allocateScratch(rasterPage.Width);
+            int[] scratch = PixelStorage.CreateRowBuffer(rasterPage.Width);
 
             for (int y = 0; y < rasterPage.Height; y++)
             {
-                scratch = rasterPage.BufferArray[y];
+                scratch = rasterPage.RowRuns[y];
 
-                RasterScratch.getBytes(scratch, onerow, 0, sz);
+                PixelStorage.UnpackRow(scratch, onerow, 0, sz);
 
                 for (int x = 0; x < rasterPage.Width; x++)
                 {
@@ -1133,11 +1131,11 @@ namespace ImageGear.Formats.DICOM
             }
 
             ImGearRasterPage raster = new ImGearRasterPage(numberOfCol, numberOfRows,
-                new ImGearColorSpace(ImGearColorSpaceIDs.Mono), new int[] { 1 }, true);
-            ImGearPixelRaster dib = (ImGearPixelRaster)raster.DIB;
+                new ImGearColorSpace(ImGearColorSpaceIDs.I), new int[] { 1 }, true);
+            RunLengthDib dib = (RunLengthDib)raster.DIB;
             int rowSize = AlignedRowSize(dib.Width, 1);
             byte[] rowBytes = new byte[rowSize];
-            int[] scratch = RasterScratch.allocateScratch(dib.Width);
+            int[] scratch = PixelStorage.CreateRowBuffer(dib.Width);
 
             for (int y = 0; y < dib.Height; y++)
             {
@@ -1145,8 +1143,8 @@ namespace ImageGear.Formats.DICOM
                 {
                     TranslateBitsToBytes(overlayData, x + y * dib.Width, rowBytes, x);
                 }
-                RasterScratch.putBytes(rowBytes, 0, scratch, dib.Width);
-                dib.BufferArray[y] = RasterScratch.copyScratch(scratch);
+                PixelStorage.a(rowBytes, 0, scratch, dib.Width);
+                dib.RowRuns[y] = PixelStorage.PackRow(scratch);
             }
 
             return raster;
@@ -1215,7 +1213,7 @@ namespace ImageGear.Formats.DICOM
 
                         ImGearARTGroup group = new ImGearARTGroup(groupNum.ToString(), "");
 
-                        int nMarkID = artpage.AddMark(mark, ImGearARTCoordinatesType.Screen, artpage.Groups.Add(group));
+                        int nMarkID = artpage.AddMark(mark, ImGearARTCoordinatesType.DEVICE_COORD, artpage.Groups.Add(group));
 
                         rasterpage = (artpage.MarkGet(nMarkID) as ImGearARTImageEmb).Page as ImGearRasterPage;
 
@@ -1279,7 +1277,7 @@ namespace ImageGear.Formats.DICOM
                     if (!useLegacyMarks)
                     {
                         if (Environment.Version.Major < 4)
-                            ImGearRasterProcessing.ChangeChannelDepths(rasterpage, new int[] { 8 }, true);
+                            ImGearRasterProcessing.ChangeChannelDepths(rasterpage, new int[] { 8 });
                     }
 
                     ImGearARTGroup group = new ImGearARTGroup(groupNum.ToString(), "");
@@ -1287,13 +1285,13 @@ namespace ImageGear.Formats.DICOM
                     if (useLegacyMarks)
                     {
                         ImGearARTImageEmb mark = new ImGearARTImageEmb(bounds, rasterpage);
-                        int nMarkID = artpage.AddMark(mark, ImGearARTCoordinatesType.Screen, artpage.Groups.Add(group));
+                        int nMarkID = artpage.AddMark(mark, ImGearARTCoordinatesType.DEVICE_COORD, artpage.Groups.Add(group));
                         rasterpage = (artpage.MarkGet(nMarkID) as ImGearARTImageEmb).Page as ImGearRasterPage;
                     }
                     else
                     {
                         ImGearARTImage mark = new ImGearARTImage(bounds, rasterpage);
-                        int nMarkID = artpage.AddMark(mark, ImGearARTCoordinatesType.Screen, artpage.Groups.Add(group));
+                        int nMarkID = artpage.AddMark(mark, ImGearARTCoordinatesType.DEVICE_COORD, artpage.Groups.Add(group));
                         rasterpage = (artpage.MarkGet(nMarkID) as ImGearARTImage).Page as ImGearRasterPage;
                     }
 
@@ -1555,7 +1553,7 @@ namespace ImageGear.Formats.DICOM
                                     else if (distanceToBorder > 0.5f) 
                                         distanceToBorder = distanceToBorder - 0.5f;
 
-                                    ImGearResolution imageResolution = dib.ImageResolution as ImGearResolution;
+                                    ImGearResolution imageResolution = (ImGearResolution)dib.ImageResolution;
                                     int resDenom = imageResolution.XNumerator;
                                     int resDPCM = imageResolution.XDenominator;
                                     int formDenom = imageResolution.YNumerator;
@@ -1563,7 +1561,7 @@ namespace ImageGear.Formats.DICOM
                                     ImGearResolutionUnits units = imageResolution.Units;
 
                                     imageResolution = new ImGearResolution(resDenom, resDPCM, formDenom, formDPCM, units);
-                                    imageResolution.ConvertUnits(ImGearResolutionUnits.Inch);
+                                    imageResolution.ConvertUnits(ImGearResolutionUnits.INCHES);
 
                                     int dpi = (int)((double)imageResolution.YNumerator / (double)imageResolution.YDenominator + 0.5);
                                     int dpmm = dpi == 0 ? (int)FontResolution : (int)(0.0254 * dpi + 0.5);  // DPI to DPMM translation
@@ -1573,7 +1571,7 @@ namespace ImageGear.Formats.DICOM
                                     int height = (int)(System.Math.Abs(distanceToBorder) * mmtoscale) + (int)(System.Math.Abs(distanceToBorder) * 0.1f);
 
                                     float fontSize = distanceToBorder;               // Calculate Font Size
-                                    fontSize = ImGearART.CalculateFontSize("Arial Unicode MS", fontSize, FontResolution, FontScale);
+                                    fontSize = ARTFontMetrics.CalculateFontSize("Arial Unicode MS", fontSize, FontResolution, FontScale);
 
                                     switch (det_section)
                                     {
@@ -1617,11 +1615,11 @@ namespace ImageGear.Formats.DICOM
 
                                     // Create ART mark
                                     ImGearARTText mark = new ImGearARTText(bounds, unformatted, SAC.FindColor(groupName, shutterColors),
-                                        ImGearARTTextType.Paragraph, 255,
+                                        ImGearARTTextType.DIRECT_TEXT, 255,
                                         null, null, false, 255, 
-                                        "Arial Unicode MS", fontSize, ImGearARTFontStyles.None,
+                                        "Arial Unicode MS", fontSize, ImGearARTFontStyles.Regular,
                                         null, callout);
-                                    int nMarkID = artPage.AddMark(mark, ImGearARTCoordinatesType.Screen, groupName);
+                                    int nMarkID = artPage.AddMark(mark, ImGearARTCoordinatesType.DEVICE_COORD, groupName);
                                 }
                             }
                         }
@@ -1658,7 +1656,7 @@ namespace ImageGear.Formats.DICOM
                                         }
                                     }
 
-                                    ImGearARTMarkType markType = ImGearARTMarkType.Unknown;
+                                    ImGearARTMarkType markType = ImGearARTMarkType.SELECT;
                                     {
                                         ImGearMetadataNode markTypeNode =
                                             curmarkTree.Children.LookUp(GraphicTypeTag);
@@ -1674,21 +1672,21 @@ namespace ImageGear.Formats.DICOM
                                                     {
                                                         case "POLYLINE":
                                                         case "POLYGON":
-                                                            markType = isClosed ? ImGearARTMarkType.PolygonObject : ImGearARTMarkType.LineObject;
+                                                            markType = isClosed ? ImGearARTMarkType.POLYGON : ImGearARTMarkType.LINE;
                                                             break;
                                                         case "DOT":
                                                         case "POINT":
-                                                            markType = ImGearARTMarkType.PointObject;
+                                                            markType = ImGearARTMarkType.POINT;
                                                             break;
                                                         case "INTERPOLATED":
                                                         case "CURVE":
-                                                            markType = ImGearARTMarkType.BezierObject;
+                                                            markType = ImGearARTMarkType.CURVE;
                                                             break;
                                                         case "CIRCLE":
                                                         case "OVAL":
                                                         case "ELLIPSOID":
                                                         case "ELLIPSE":
-                                                            markType = ImGearARTMarkType.Ellipse;
+                                                            markType = ImGearARTMarkType.ELLIPSE;
                                                             break;
                                                     }
                                                 }
@@ -1773,23 +1771,23 @@ namespace ImageGear.Formats.DICOM
                                     ImGearARTMark mark = null;
                                     switch (markType)
                                     {
-                                        case ImGearARTMarkType.BezierObject:
+                                        case ImGearARTMarkType.CURVE:
                                             mark = new ImGearARTCurve(
                                                 pointsArray,
                                                 SAC.FindColor(groupName, shutterColors));
                                             break;
-                                        case ImGearARTMarkType.LineObject:
+                                        case ImGearARTMarkType.LINE:
                                             mark = new ImGearARTPolyline(
                                                     pointsArray,
                                                     SAC.FindColor(groupName, shutterColors));
                                             ((ImGearARTPolyline)mark).IsClosed = hasFilledAttribute;
                                             break;
-                                        case ImGearARTMarkType.PolygonObject:
+                                        case ImGearARTMarkType.POLYGON:
                                             mark = new ImGearARTPolygon(
                                                     pointsArray,
                                                     SAC.FindColor(groupName, shutterColors));
                                             break;
-                                        case ImGearARTMarkType.PointObject:
+                                        case ImGearARTMarkType.POINT:
                                             {
                                                 int pointSize = Math.Max(Math.Min(dib.Width, dib.Height) / 100, 2) / 2;
                                                 mark = new ImGearARTPoint(
@@ -1797,7 +1795,7 @@ namespace ImageGear.Formats.DICOM
                                                         SAC.FindColor(groupName, shutterColors), pointSize, 255);
                                             }
                                             break;
-                                        case ImGearARTMarkType.Ellipse:
+                                        case ImGearARTMarkType.ELLIPSE:
                                             ImGearRectangle boundingRect = new ImGearRectangle(0, 0);
                                             if (pointsArray.Length == 2) //Radius with center
                                             {
@@ -1843,14 +1841,14 @@ namespace ImageGear.Formats.DICOM
                                             else
                                             {
                                                 mark = new ImGearARTEllipse(boundingRect,
-                                                    SAC.FindColor(groupName, shutterColors), ImGearARTPenStyle.Solid, 1);
+                                                    SAC.FindColor(groupName, shutterColors), ImGearARTPenStyle.SOLID, 1);
                                             }
                                             break;
                                     }
 
                                     if (null != mark)
                                     {
-                                        int nMarkID = artPage.AddMark(mark, ImGearARTCoordinatesType.Screen, groupName);
+                                        int nMarkID = artPage.AddMark(mark, ImGearARTCoordinatesType.DEVICE_COORD, groupName);
                                     }
                                 }
                             }
@@ -1877,7 +1875,7 @@ namespace ImageGear.Formats.DICOM
             }
             catch (System.IO.FileNotFoundException ex)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.FileDoesNotExist, "Input file name: " + ex.FileName + ".");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Input file name: " + ex.FileName + ".");
             }
         }
 
@@ -1885,7 +1883,7 @@ namespace ImageGear.Formats.DICOM
         {
             int width = 0; 
             int height = 0;
-            ImGearColorSpace cs = new ImGearColorSpace(ImGearColorSpaceIDs.NullSpace);
+            ImGearColorSpace cs = new ImGearColorSpace(ImGearColorSpaceIDs.NONE);
             ImGearRasterPage outputPage = new ImGearRasterPage(width, height, cs, new int[] { 0 }, false);
             ImGearMetadataTree tree = (ImGearMetadataTree)metadata.Child.Clone();
             outputPage.Metadata.Child = tree;
@@ -1938,7 +1936,7 @@ namespace ImageGear.Formats.DICOM
             }
             catch (System.IO.FileNotFoundException ex)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.FileDoesNotExist, "Input file name: " + ex.FileName + ".");
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Input file name: " + ex.FileName + ".");
                 result = null;
             }
 
@@ -2249,21 +2247,22 @@ namespace ImageGear.Formats.DICOM
 
             int dpmm = (int)FontResolution; // dots per mm
             int dpi = (int)FontResolution; // dots per inch
-            ImGearResolution imageResolution = null;
+            IImGearResolution imageResolution = null;
 
             if (null != page.DIB)
             {
                 if (null != page.DIB.ImageResolution)
                 {
-                    ImGearResolution imr = page.DIB.ImageResolution as ImGearResolution;
-                    imageResolution = new ImGearResolution(
+                    ImGearResolution imr = (ImGearResolution)page.DIB.ImageResolution;
+                    ImGearResolution converted = new ImGearResolution(
                         imr.XNumerator, 
                         imr.XDenominator, 
                         imr.YNumerator,
                         imr.YDenominator, 
                         imr.Units);
 
-                    imageResolution.ConvertUnits(ImGearResolutionUnits.Inch);
+                    converted.ConvertUnits(ImGearResolutionUnits.INCHES);
+                    imageResolution = converted;
                 }
             }
 
@@ -2384,7 +2383,7 @@ namespace ImageGear.Formats.DICOM
 
                     switch (artGroup[markCount].Type)
                     {
-                        case ImGearARTMarkType.LineObject:
+                        case ImGearARTMarkType.LINE:
                             {
                                 ImGearARTPolyline line = (ImGearARTPolyline)artGroup[markCount];
                                 pointsArr = FloatArrayFromPoints(line.Points);
@@ -2396,7 +2395,7 @@ namespace ImageGear.Formats.DICOM
                                 }
                             }
                             break;
-                        case ImGearARTMarkType.FilledPolygon:
+                        case ImGearARTMarkType.FILLED_POLYGON:
                             {
                                 ImGearARTFilledPolygon polygon = (ImGearARTFilledPolygon)artGroup[markCount];
                                 pointsArr = FloatArrayFromPoints(polygon.Points);
@@ -2405,7 +2404,7 @@ namespace ImageGear.Formats.DICOM
                                 filledString = "Y";
                             }
                             break;
-                        case ImGearARTMarkType.PolygonObject:
+                        case ImGearARTMarkType.POLYGON:
                             {
                                 ImGearARTPolygon polygon = (ImGearARTPolygon)artGroup[markCount];
                                 pointsArr = FloatArrayFromPoints(polygon.Points);
@@ -2414,7 +2413,7 @@ namespace ImageGear.Formats.DICOM
                                 filledString = GetFilledStringFromGivenColor(polygon.FillColor);
                             }
                             break;
-                        case ImGearARTMarkType.PointObject:
+                        case ImGearARTMarkType.POINT:
                             {
                                 ImGearARTPoint point = (ImGearARTPoint)artGroup[markCount];
                                 pointsArr = FloatArrayFromPoint(point.X, point.Y);
@@ -2422,7 +2421,7 @@ namespace ImageGear.Formats.DICOM
                                 stringType = "POINT";
                             }
                             break;
-                        case ImGearARTMarkType.BezierObject:
+                        case ImGearARTMarkType.CURVE:
                             {
                                 ImGearARTCurve curve = (ImGearARTCurve)artGroup[markCount];
                                 pointsArr = FloatArrayFromPoints(curve.Points);
@@ -2431,7 +2430,7 @@ namespace ImageGear.Formats.DICOM
                                 filledString = "N";
                             }
                             break;
-                        case ImGearARTMarkType.Ellipse:
+                        case ImGearARTMarkType.ELLIPSE:
                             {
                                 ImGearARTEllipse ellipse = (ImGearARTEllipse)artGroup[markCount];
                                 pointsArr = FloatArrayFromRectangle(ellipse.Bounds);
@@ -2440,7 +2439,7 @@ namespace ImageGear.Formats.DICOM
                                 filledString = GetFilledStringFromGivenColor(ellipse.FillColor);
                             }
                             break;
-                        case ImGearARTMarkType.FilledEllipse:
+                        case ImGearARTMarkType.FILLED_ELLIPSE:
                             {
                                 ImGearARTFilledEllipse ellipse = (ImGearARTFilledEllipse)artGroup[markCount];
                                 pointsArr = FloatArrayFromRectangle(ellipse.Bounds);
@@ -2449,7 +2448,7 @@ namespace ImageGear.Formats.DICOM
                                 filledString = "Y";
                             }
                             break;
-                        case ImGearARTMarkType.HollowEllipse:
+                        case ImGearARTMarkType.HOLLOW_ELLIPSE:
                             {
                                 ImGearARTHollowEllipse ellipse = (ImGearARTHollowEllipse)artGroup[markCount];
                                 pointsArr = FloatArrayFromRectangle(ellipse.Bounds);
@@ -2458,13 +2457,13 @@ namespace ImageGear.Formats.DICOM
                                 filledString = "N";
                             }
                             break;
-                        case ImGearARTMarkType.Text:
+                        case ImGearARTMarkType.TEXT:
                             {
                                 ImGearARTText text = (ImGearARTText)artGroup[markCount];
                                 isTextAnnotation = true;
                                 currentText = text.Text;
                                 textBounds = (IImGearRectangle)text.Bounds;
-                                cpl = ImGearART.CalculateCPL(text.FontName, text.FontSize, FontResolution, FontScale);
+                                cpl = ARTFontMetrics.CalculateCPL(text.FontName, text.FontSize, FontResolution, FontScale);
                                 boundingBoxTopLeft = new float[] { text.Bounds.Left, text.Bounds.Top };
                                 boundingBoxBottomRight = new float[] { text.Bounds.Right, text.Bounds.Bottom };
                                 if (null != text.Callout)
@@ -2474,24 +2473,24 @@ namespace ImageGear.Formats.DICOM
                                 }
                             }
                             break;
-                        case ImGearARTMarkType.TypedText:
+                        case ImGearARTMarkType.TYPED_TEXT:
                             {
                                 ImGearARTTypedText text = (ImGearARTTypedText)artGroup[markCount];
                                 isTextAnnotation = true;
                                 currentText = text.Text;
                                 textBounds = (IImGearRectangle)text.Bounds;
-                                cpl = ImGearART.CalculateCPL(text.FontName, text.FontSize, FontResolution, FontScale);
+                                cpl = ARTFontMetrics.CalculateCPL(text.FontName, text.FontSize, FontResolution, FontScale);
                                 boundingBoxTopLeft = new float[] { text.Bounds.Left, text.Bounds.Top };
                                 boundingBoxBottomRight = new float[] { text.Bounds.Right, text.Bounds.Bottom };
                             }
                             break;
-                        case ImGearARTMarkType.TextCallout:
+                        case ImGearARTMarkType.CALLOUT:
                             {
                                 ImGearARTTextCallout text = (ImGearARTTextCallout)artGroup[markCount];
                                 isTextAnnotation = true;
                                 currentText = text.Text;
                                 textBounds = (IImGearRectangle)text.Bounds;
-                                cpl = ImGearART.CalculateCPL(text.FontName, text.FontSize, FontResolution, FontScale);
+                                cpl = ARTFontMetrics.CalculateCPL(text.FontName, text.FontSize, FontResolution, FontScale);
                                 boundingBoxTopLeft = new float[] { text.Bounds.Left, text.Bounds.Top };
                                 boundingBoxBottomRight = new float[] { text.Bounds.Right, text.Bounds.Bottom };
                                 if (null != text.Callout)
@@ -2894,7 +2893,7 @@ namespace ImageGear.Formats.DICOM
         {
             if (!CheckForLUTValidity(lookupTable))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.LUTIsInvalid,
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_LOOK_UP_TABLE,
                     "Wrong LUT passed in the method, unsigned, 8 bit LUT is required");
             }
             switch (scheme)
@@ -2938,17 +2937,17 @@ namespace ImageGear.Formats.DICOM
         {
             if (!CheckForLUTValidity(lookupTable))
             {
-                ImGearException.ThrowError(ImGearErrorCodes.LUTIsInvalid,
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_LOOK_UP_TABLE,
                     "Wrong LUT passed in the method, unsigned, 8 bit LUT is required");
             }
             if (lowFillColor.ChannelCount != 3 || lowFillColor.BitsPerChannel != 8)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.LUTIsInvalid,
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_LOOK_UP_TABLE,
                     "Wrong low threshold color is passed in the method, three channel 8 bit is required");
             }
             if (highFillColor.ChannelCount != 3 || highFillColor.BitsPerChannel != 8)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.LUTIsInvalid,
+                ImGearException.ThrowError(ImGearErrorCodes.INVALID_LOOK_UP_TABLE,
                     "Wrong high theshold color is passed in the method, three channel 8 bit is required");
             }
             int i = 0;

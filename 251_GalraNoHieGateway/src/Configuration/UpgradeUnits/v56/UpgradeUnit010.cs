@@ -29,7 +29,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v56
         /// </summary>
         public override List<UpgradeActivity> ExecuteInternal(List<DocumentWithMetadata> documents, IProgressReporter progressReporter)
         {
-            var config = GetConfig(documents, Versioning.VersionedDocumentType.Config);
+            var config = GetConfig(documents, GalraNo.Hie.Configuration.Versioning.VersionedDocumentType.Config);
 
             // Build document activities into a common list to be returned.
             List<UpgradeActivity> upgradeActivities = new List<UpgradeActivity>();

@@ -22,7 +22,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v56
         /// </summary>
         public override List<UpgradeActivity> ExecuteInternal(List<DocumentWithMetadata> documents, IProgressReporter progressReporter)
         {
-            var config = GetConfig(documents, Versioning.VersionedDocumentType.Config);
+            var config = GetConfig(documents, GalraNo.Hie.Configuration.Versioning.VersionedDocumentType.Config);
             return AddCodeBaseAppSetting(config.Document, progressReporter).AsList();
         }
 

@@ -8,7 +8,6 @@ using GalraNo.Hie.Configuration;
 using GalraNo.Hie.Configuration.Attributes;
 using GalraNo.Hie.Configuration.Versioning;
 using GalraNo.Hie.Core.Extensions;
-using GalraNo.Hie.Gateway.Model;
 using GalraNo.Hie.PatientServices.Core.HieGatewayConfiguration;
 
 namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
