@@ -9,7 +9,7 @@ namespace GalraNo.Controls.Grids
     /// alternate in colour, sorted by one column (clicking a header sorts by it, again reverses),
     /// column widths that can be locked and headers that can show their text as a tool tip.
     /// </summary>
-    public class NGListView : ListView
+    public partial class NGListView : ListView
     {
         private Color m_AlternatingBackColor = SystemColors.Window;
         private int m_SortedColumn = -1;

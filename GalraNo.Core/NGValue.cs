@@ -76,6 +76,13 @@ namespace GalraNo.Core
             return DigitsOf(GetString());
         }
 
+        /// <summary>The sex as a word: M Male, F Female, anything else Unknown.</summary>
+        public string GetNGSexFormatted()
+        {
+            string sex = GetString().Trim().ToUpperInvariant();
+            return sex == "M" ? "Male" : sex == "F" ? "Female" : "Unknown";
+        }
+
         /// <summary>The zip code as stored: its digits alone (12345-6789 gives 123456789).</summary>
         public string GetNGZip()
         {

@@ -232,6 +232,12 @@ namespace GalraNo.Data
             get { return m_Driver ?? (m_Driver = new DBDriver(this)); }
         }
 
+        /// <summary>Loads the client's driver helper now (DBDriver; it is otherwise made when first asked for).</summary>
+        public DBDriver LoadProvider()
+        {
+            return DBDriver;
+        }
+
         /// <summary>The server's kind, from the ODBC driver's name (SqlClient is always SQL Server).</summary>
         public DatabaseType DBType
         {

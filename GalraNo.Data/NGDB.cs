@@ -60,6 +60,42 @@ namespace GalraNo.Data
             }
         }
 
+        /// <summary>Runs the query and returns its reader; the connection closes when the reader is closed.</summary>
+        public IDataReader Query(string sql, CommandBehavior behavior)
+        {
+            if (LogSQL)
+                Trace.WriteLine(sql);
+            DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance);
+            return client.Query(sql, behavior | CommandBehavior.CloseConnection);
+        }
+
+        /// <summary>Writes the binary column of the reader's current row to the file: 0 when written, 1 when the column is empty or cannot be read.</summary>
+        public int StoreBlobToFile(IDataReader reader, int column, string path)
+        {
+            try
+            {
+                if (reader.IsDBNull(column))
+                    return 1;
+                using (System.IO.FileStream file = new System.IO.FileStream(path, System.IO.FileMode.Create, System.IO.FileAccess.Write))
+                {
+                    byte[] buffer = new byte[65536];
+                    long offset = 0;
+                    long read;
+                    while ((read = reader.GetBytes(column, offset, buffer, 0, buffer.Length)) > 0)
+                    {
+                        file.Write(buffer, 0, (int)read);
+                        offset += read;
+                    }
+                }
+                return 0;
+            }
+            catch (System.Exception ex)
+            {
+                Trace.WriteLine("StoreBlobToFile: " + ex.Message);
+                return 1;
+            }
+        }
+
         /// <summary>Runs the statement; returns the number of rows it touched.</summary>
         public int ExecuteNonQuery(string sql)
         {

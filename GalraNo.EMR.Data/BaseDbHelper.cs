@@ -22,5 +22,16 @@ namespace GalraNo.EMR.Data
         {
             return DateTime.Now;
         }
+
+        /// <summary>
+        /// Whether a state's DEA schedule (1 to 5) takes the place of the federal one: only where it is stricter
+        /// (a lower schedule number) or the drug is not scheduled federally (0).
+        /// </summary>
+        public static bool IsValidStateDeaId(int stateDeaId, int federalDeaId)
+        {
+            if (stateDeaId < 1 || stateDeaId > 5)
+                return false;
+            return federalDeaId <= 0 || stateDeaId < federalDeaId;
+        }
     }
 }

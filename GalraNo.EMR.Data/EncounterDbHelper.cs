@@ -13,7 +13,7 @@ namespace GalraNo.EMR.Data
     }
 
     /// <summary>Encounter look-ups.</summary>
-    public class EncounterDbHelper
+    public partial class EncounterDbHelper
     {
         /// <summary>The encounter of that id, or null.</summary>
         public EncounterData GetEncounterBasicInfo(string encId)

@@ -42,3 +42,17 @@ namespace GalraNo.EMR.Data
         }
     }
 }
+
+namespace GalraNo.EMR.Data
+{
+    /// <summary>A location as the contracts carry it.</summary>
+    public static class LocationHelper
+    {
+        /// <summary>The location of that id (its id and name); null when there is none.</summary>
+        public static GalraNo.EMR.Contracts.LocationContract GetLocation(System.Guid locationId)
+        {
+            LocationData location = new LocationDbHelper().GetDetailLocationInfo(locationId);
+            return location == null ? null : new GalraNo.EMR.Contracts.LocationContract { LocationId = location.Id, LocationName = location.Name };
+        }
+    }
+}

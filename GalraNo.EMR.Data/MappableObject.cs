@@ -6,6 +6,15 @@ namespace GalraNo.EMR.Data
     /// <summary>Base of the EMR data objects that can be turned into a derived (or related) type carrying the same values.</summary>
     public class MappableObject
     {
+        public MappableObject()
+        {
+        }
+
+        /// <summary>The derived type names itself (the map-based data objects).</summary>
+        public MappableObject(Type objectType)
+        {
+        }
+
         /// <summary>A new object of that type with every public property of the same name and a fitting type copied from this one.</summary>
         public MappableObject CreateDerivedObjectFromThisObject(Type derivedType)
         {

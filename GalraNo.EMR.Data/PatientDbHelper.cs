@@ -5,7 +5,7 @@ using GalraNo.Data;
 namespace GalraNo.EMR.Data
 {
     /// <summary>Patient look-ups of the EHR banner.</summary>
-    public static class PatientDbHelper
+    public partial class PatientDbHelper
     {
         /// <summary>
         /// The weight in kilograms last recorded for the patient (vital_signs_), in the practice or, for an

@@ -58,6 +58,7 @@ namespace GalraNo.EMR.Data
                 public static readonly PrefKey erx_validate_with_api = new PrefKey("ePrescribing", "erx_validate_with_api");
                 public static readonly PrefKey internal_pharmacy = new PrefKey("ePrescribing", "internal_pharmacy");
                 public static readonly PrefKey allow_non_numeric_qty = new PrefKey("ePrescribing", "allow_non_numeric_qty");
+                public static readonly PrefKey refill_inactive_med_alert = new PrefKey("ePrescribing", "refill_inactive_med_alert");
             }
 
             /// <summary>The fax preferences (142): queue folder, cover page file, area code rules, cover page switches.</summary>
@@ -86,6 +87,20 @@ namespace GalraNo.EMR.Data
         {
             string value = Value(key);
             return value.Length == 0 ? defaultValue : value;
+        }
+
+        /// <summary>A preference's value as an item.</summary>
+        public class ClsPrefItem
+        {
+            public int iPrefId;
+            public string sPrefValue;
+        }
+
+        /// <summary>The preference of that id for this user as an item; null when none is set.</summary>
+        public ClsPrefItem PrefItem(int preferenceId)
+        {
+            string value = Value(preferenceId);
+            return value.Length == 0 ? null : new ClsPrefItem { iPrefId = preferenceId, sPrefValue = value };
         }
 
         /// <summary>The value of the preference of that id for this user ("" when none is set).</summary>

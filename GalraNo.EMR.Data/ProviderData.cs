@@ -3,7 +3,7 @@ using System;
 namespace GalraNo.EMR.Data
 {
     /// <summary>A provider at a practice: ids, NPI, taxonomy and the address a request sends.</summary>
-    public class ProviderData
+    public partial class ProviderData
     {
         public Guid Id { get; set; }
         public string EnterpriseId { get; set; }

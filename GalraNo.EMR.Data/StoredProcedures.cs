@@ -5,7 +5,7 @@ using GalraNo.Data;
 namespace GalraNo.EMR.Data
 {
     /// <summary>The EMR's stored procedure calls that return no rows.</summary>
-    public static class StoredProcedures
+    public static partial class StoredProcedures
     {
         /// <summary>Sets the patient's no-active-medications flag ("Y"/"N") in the practice, or in every practice of the enterprise for an enterprise chart.</summary>
         public static bool SetNoActiveMedsInd(string personId, string practiceId, string flag, string enterpriseId, bool isEnterpriseChart)

@@ -31,6 +31,24 @@ namespace GalraNo.EMR.Data
                 return true;
             }
         }
+
+        /// <summary>Stores the user's value of the item in the enterprise and practice (replacing the one stored).</summary>
+        public static bool SetUserPrefValue(string itemName, string enterpriseId, string practiceId, string userId, string value)
+        {
+            int user;
+            if (!int.TryParse(userId, out user))
+                return false;
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                SmartParam[] p = { new SmartParam("@enterprise_id", enterpriseId ?? string.Empty), new SmartParam("@practice_id", practiceId ?? string.Empty),
+                    new SmartParam("@user_id", user), new SmartParam("@item_name", itemName), new SmartParam("@item_value", value) };
+                if (client.ExecuteNonQuery("UPDATE user_pref SET item_value = @item_value WHERE enterprise_id = @enterprise_id AND practice_id = @practice_id "
+                    + "AND user_id = @user_id AND item_name = @item_name", p) > 0)
+                    return true;
+                return client.ExecuteNonQuery("INSERT INTO user_pref (enterprise_id, practice_id, user_id, item_name, item_value) "
+                    + "VALUES (@enterprise_id, @practice_id, @user_id, @item_name, @item_value)", p) > 0;
+            }
+        }
     }
 
     /// <summary>Reads a setting from an INI file (a bare file name is looked for in the Windows directory, else beside the program).</summary>

@@ -15,9 +15,11 @@ namespace GalraNo.EMR.Data
         /// <summary>The value last loaded or saved; null when the user has none.</summary>
         public string Value { get; private set; }
 
-        public void Load()
+        /// <summary>Loads the value; false when the user has none.</summary>
+        public bool Load()
         {
             Value = PreferenceHelper.GetUserPreference<string>(null, m_name, m_cached);
+            return Value != null;
         }
 
         public void Save(string value)

@@ -43,6 +43,12 @@ namespace GalraNo.EMR.Security
         public const int IDDMR_ADD_USER_SNOMED_SYNONYM = 900103;
         public const int IDDMR_ADD_PRACTICE_SNOMED_SYNONYM = 900104;
         public const int IDDMR_PHARMACY = 900105;
+        // Operations the EHR screens (201) check; no source gives their numbers, so each takes a new one.
+        public const int IDDMR_USER_SUPPRESS_DUR = 900201;
+        public const int IDDMR_ERXPRESCRIPT = 900202;
+        public const int IDDRM_DOCUMENT_EDIT_CATEGORY_SELECTION = 900203;
+        /// <summary>The right a yes/no operation is granted by (its view right).</summary>
+        public const int YES_PERM = VIEW_PERM;
 
         /// <summary>The signed-in user's token.</summary>
         public static IUserAccessToken Instance { get; set; }

@@ -59,7 +59,11 @@ namespace GalraNo.Erx.Data
     public enum enumSureScriptsCNType
     {
         Telephone, Fax, Pager, Home, Work, Primary, Secondary, HomePhone, BusinessPhone, BusinessFax, WorkPhone,
-        PrimaryPhone, NightPhone, ElectronicMail, TEDynamicCommunicationChannel
+        PrimaryPhone, NightPhone, ElectronicMail, TEDynamicCommunicationChannel,
+        // No source gives a qualifier for a mobile number: new value, uniqueness only.
+        MC,
+        // The names the other version of the refill screens uses for the same qualifiers.
+        PrimaryTelephone = TEDynamicCommunicationChannel, Business = BusinessPhone, EMail = ElectronicMail, HM = HomePhone, WP = WorkPhone
     }
 
     /// <summary>Qualifier of an e-mail address in a SCRIPT message.</summary>
@@ -76,6 +80,12 @@ namespace GalraNo.Erx.Data
     {
         public string Number { get; set; }
         public enumSureScriptsCNType Type { get; set; }
+
+        /// <summary>The qualifier as a label.</summary>
+        public string TypeStr
+        {
+            get { return Type.ToString(); }
+        }
     }
 }
 

@@ -49,6 +49,9 @@ namespace GalraNo.Erx
     {
         public CommunicationMessageReader(enumMessageSchema schema) : base(schema) { }
 
+        /// <summary>A reader for a message of that enrollment (its schema is the message's own).</summary>
+        public CommunicationMessageReader(GalraNo.Erx.Enrollment.enumEnrollmentType enrollmentType) : base(enumMessageSchema.Unknown) { }
+
         public CommunicationMessage GetCommunicationMessage(string message)
         {
             XmlDocument doc = MessageXml.Load(message);
@@ -84,6 +87,9 @@ namespace GalraNo.Erx
     {
         public NewRxReader(enumMessageSchema schema) : base(schema) { }
 
+        /// <summary>A reader for a message of that enrollment (its schema is the message's own).</summary>
+        public NewRxReader(GalraNo.Erx.Enrollment.enumEnrollmentType enrollmentType) : base(enumMessageSchema.Unknown) { }
+
         public NewRxRequest GetNewRxRequest(string message)
         {
             NewRxRequest r = new NewRxRequest();
@@ -95,6 +101,9 @@ namespace GalraNo.Erx
     public class RxRefillRequestReader : MessageReaderBase
     {
         public RxRefillRequestReader(enumMessageSchema schema) : base(schema) { }
+
+        /// <summary>A reader that takes the schema from the message it reads.</summary>
+        public RxRefillRequestReader() : base(enumMessageSchema.Unknown) { }
 
         public RxRefillRequest GetRxRefillRequestReader(string message)
         {
@@ -226,6 +235,7 @@ namespace GalraNo.Erx.Data
             enumBroadcastActionCode action;
             if (Enum.TryParse(MessageXml.Text(MessageXml.Body(MessageXml.Load(message)), "BroadcastActionCode"), out action))
                 r.BroadcastActionCode = action;
+            r.TransactionSupport = MessageXml.Text(MessageXml.Body(MessageXml.Load(message)), "TransactionSupport");
             return r;
         }
     }

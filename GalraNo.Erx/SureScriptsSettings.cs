@@ -29,6 +29,8 @@ namespace GalraNo.Erx
 
         public string SiteID { get; private set; }
         public string WebServiceUrl { get; private set; }
+        /// <summary>The message export address (SS_MSG_EXPORT_URL): the web service address under the name the med history worker uses.</summary>
+        public string ExportURL { get { return WebServiceUrl; } }
         public string ProxyAddress { get; private set; }
         public int TimeoutSeconds { get; private set; }
 

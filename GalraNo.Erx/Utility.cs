@@ -12,7 +12,7 @@ using GalraNo.NextMD.Data;
 
 namespace GalraNo.Erx
 {
-    public static class Utility
+    public static partial class Utility
     {
         /// <summary>
         /// The message type GUID the mail-order integrator's messages are handled under. No source gives

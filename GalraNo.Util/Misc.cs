@@ -6,6 +6,19 @@ namespace GalraNo.Util
     /// <summary>Formatting of people's names and phone numbers for display.</summary>
     public static class Misc
     {
+        /// <summary>A user's name as "Last, First M." (the short form of BuildFullPersonName).</summary>
+        public static string BuildUserName(string lastName, string firstName, string middleName)
+        {
+            return BuildFullPersonName(lastName, firstName, middleName, null, null, false, false);
+        }
+
+        /// <summary>A provider's name as "Last, First Middle", followed by ", degree" when there is one.</summary>
+        public static string BuildProviderName(string lastName, string firstName, string middleName, string degree)
+        {
+            string name = BuildFullPersonName(lastName, firstName, middleName, null, null, true, false);
+            return string.IsNullOrWhiteSpace(degree) ? name : name + ", " + degree.Trim();
+        }
+
         /// <summary>
         /// A person's name as "Last, First Middle"; with the suffix and prefix setting on, the suffix follows the
         /// last name ("Last Jr, First") and, in the full form, the prefix leads the first name ("Last, Dr First

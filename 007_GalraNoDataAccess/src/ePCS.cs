@@ -595,7 +595,20 @@ namespace GalraNo.DataAccess
             ErxMessageFailedInTransmission,
             ProviderInvalidDeaNumber,
             GeneralProviderError,
-            DenyRefillERxMessageCreated
+            DenyRefillERxMessageCreated,
+            // The names part 201's EPCS screens log under; no source numbers them: appended, uniqueness only.
+            INFORMATION,
+            WARNING,
+            GALRANO_LOGIN_FAILURE,
+            TOKEN_AUTH_FAILURE,
+            GENERAL_AUTH_FAILURE,
+            AUTH_CANCELLED,
+            EPCS_PROVIDER_NOT_CORRECT,
+            PROV_NOT_ACTIVE,
+            EPCS_PROVIDER_DEA_INVALID,
+            NO_RX_EPCS_SERVLEVEL,
+            EPCS_NOT_SETUP,
+            eRxErrorMessage
         }
 
         #endregion public enums

@@ -359,6 +359,10 @@ Public Enum LookupSearchStatus
 	ngSearchFiles = 9408
 	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
 	Success = 200001
+	' The EHR refill screens (201): the person picked (lssSelected's), and a person found who still needs clerical
+	' data (no source numbers it: a new value).
+	ctStatus_Selected = lssSelected
+	NeedPersonClerical = 20101
 End Enum
 
 ''' <summary>
@@ -390,6 +394,7 @@ Public Enum SourceApplication
 	' Other versions' names (113 BusinessModel): the clinical, practice-management, imaging and
 	' undefined sources above; the business model's own screens and callers, numbered from 101.
 	EMR = ngSourceEMR
+	EMRApp = ngSourceEMR
 	ngEMR = ngSourceEMR
 	snxEMR = ngSourceEMR
 	ngSourceEHR = ngSourceEMR

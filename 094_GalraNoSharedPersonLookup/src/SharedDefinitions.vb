@@ -112,6 +112,10 @@ Public Enum SearchMode
     fSelectOrAddModify = 200001
     ' Another version's name (010 ReportDesigner); no source gives its mode, so a new value.
     EMR_SEARCH = 10001
+    ' The EHR refill screens (201): an exact search and a lookup that may update the person; no source gives
+    ' their modes, so new values.
+    ctSearchExact = 20101
+    LookupModeUpdate = 20102
 End Enum
 Public Enum ViewByDefaultValues
     ngViewByUndefined

@@ -44,9 +44,9 @@ namespace GalraNo.Dialogs
 
             try
             {
-                if (ColumnToSort == renbeTorolumn || ColumnToSort == miTimeColumn)
+                if (IsDate || ColumnToSort == renbeTorolumn || ColumnToSort == miTimeColumn)
                 {
-                    if (ColumnToSort == renbeTorolumn)
+                    if (IsDate || ColumnToSort == renbeTorolumn)
                     {
                         sValue1 = listviewX.SubItems[ColumnToSort].Text;
                         sValue2 = listviewY.SubItems[ColumnToSort].Text;
@@ -121,6 +121,9 @@ namespace GalraNo.Dialogs
                 return OrderOfSort;
             }
         }
+
+        /// <summary>The sorted column holds dates (compared as dates, whatever its number).</summary>
+        public bool IsDate { get; set; }
 
         public int TimeColumn
         {

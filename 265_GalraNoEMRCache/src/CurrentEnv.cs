@@ -37,6 +37,12 @@ namespace GalraNo.EMR.Cache
         /// <summary>The user's patient-sharing filter (user_filter.patient_share_type): I, E, B or empty; null until read.</summary>
         public static string szInclExclFlag;
 
+        /// <summary>Whether the user's patient-sharing filter includes patients by list (I, or B: both).</summary>
+        public static bool IsInclusionEnabled()
+        {
+            return szInclExclFlag == "I" || szInclExclFlag == "B";
+        }
+
         /// <summary>Whether queue items may be accepted only once they are completed (final sign-off).</summary>
         public static bool bAllowFinalSignOffOnly;
 

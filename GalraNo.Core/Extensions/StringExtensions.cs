@@ -18,6 +18,15 @@ namespace GalraNo.Core.Extensions
             return string.IsNullOrEmpty(value);
         }
 
+        /// <summary>Whether the text is a GUID; the all-zero GUID counts only when excludeEmpty is false.</summary>
+        public static bool IsValidGuid(this string value, bool excludeEmpty = true)
+        {
+            System.Guid id;
+            if (!System.Guid.TryParse(value, out id))
+                return false;
+            return !excludeEmpty || id != System.Guid.Empty;
+        }
+
         /// <summary>string.Format with the format as the target (as FormatStr).</summary>
         public static string FormatString(this string format, params object[] args)
         {

@@ -5,7 +5,7 @@ using GalraNo.Data;
 namespace GalraNo.EMR.Data
 {
     /// <summary>One shared reader per record type: opens the database and reads the records that match the input record.</summary>
-    public class SmartDBHelper<T, TKey> where T : ISmartDBRecord<T>
+    public class SmartDBHelper<T, TKey> : System.IDisposable where T : ISmartDBRecord<T>
     {
         private static readonly SmartDBHelper<T, TKey> s_instance = new SmartDBHelper<T, TKey>();
         public static SmartDBHelper<T, TKey> Instance { get { return s_instance; } }
@@ -16,6 +16,11 @@ namespace GalraNo.EMR.Data
             {
                 return input.ReadTable(client);
             }
+        }
+
+        /// <summary>Each read opens and closes its own connection, so there is nothing to release.</summary>
+        public void Dispose()
+        {
         }
     }
 }

@@ -10,6 +10,9 @@ namespace GalraNo.EMR.Data.Common
         bool IsUserSelfProvider(string enterpriseId, string practiceId, string providerId, string userId);
         UserData GetProviderUser(string enterpriseId, string practiceId, string providerId);
         List<UserData> GetAllProviderDelegates(string providerId, string practiceId);
+        string GetProviderName(string providerId);
+        void DeleteAllProviderDelegates(string providerId, string practiceId);
+        void SaveProviderDelegates(List<UserData> delegates, string providerId, string practiceId, int userId);
     }
 
     /// <summary>Providers' users and prescribing delegates (user_provider_xref, prescriber_delegate).</summary>
@@ -52,7 +55,7 @@ namespace GalraNo.EMR.Data.Common
             if (!Guid.TryParse(providerId, out id))
                 return list;
             using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
-            using (SmartDataTable table = new SmartDataTable("SELECT d.user_id, u.first_name, u.last_name, u.mi, d.erx_ind, d.print_fax_ind FROM prescriber_delegate d "
+            using (SmartDataTable table = new SmartDataTable("SELECT d.user_id, u.first_name, u.last_name, u.mi, d.erx_ind, d.print_fax_ind, u.erx_ind AS user_erx_ind, u.print_fax_ind AS user_print_fax_ind FROM prescriber_delegate d "
                 + "LEFT OUTER JOIN user_mstr u ON u.user_id = d.user_id WHERE d.provider_id = @provider_id AND d.practice_id = @practice_id ORDER BY d.user_id",
                 client, new SmartParam("@provider_id", id), new SmartParam("@practice_id", practiceId)))
             {
@@ -61,11 +64,57 @@ namespace GalraNo.EMR.Data.Common
                     list.Add(new UserData
                     {
                         UserId = r["user_id"].GetInt32(), FirstName = r["first_name"].GetString(), LastName = r["last_name"].GetString(),
-                        MiddleInitial = r["mi"].GetString(), CanErx = r["erx_ind"].GetBooleanSafe(), CanPrintFax = r["print_fax_ind"].GetBooleanSafe()
+                        MiddleInitial = r["mi"].GetString(), CanErx = r["erx_ind"].GetBooleanSafe(), CanPrintFax = r["print_fax_ind"].GetBooleanSafe(),
+                        HasErxPermissions = r["user_erx_ind"].GetString() == "Y", HasPrintFaxPermissions = r["user_print_fax_ind"].GetString() == "Y"
                     });
                 }
             }
             return list;
+        }
+
+        /// <summary>The provider's name ("First Last"); empty when the provider is not there.</summary>
+        public string GetProviderName(string providerId)
+        {
+            Guid id;
+            if (!Guid.TryParse(providerId, out id))
+                return string.Empty;
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            using (SmartDataTable table = new SmartDataTable("SELECT first_name, last_name FROM provider_mstr WHERE provider_id = @provider_id", client,
+                new SmartParam("@provider_id", id)))
+            {
+                return table.Count == 0 ? string.Empty : (table[0]["first_name"].GetString() + " " + table[0]["last_name"].GetString()).Trim();
+            }
+        }
+
+        /// <summary>Removes all of the provider's prescribing delegates in the practice.</summary>
+        public void DeleteAllProviderDelegates(string providerId, string practiceId)
+        {
+            Guid id;
+            if (!Guid.TryParse(providerId, out id))
+                return;
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                client.ExecuteNonQuery("DELETE FROM prescriber_delegate WHERE provider_id = @provider_id AND practice_id = @practice_id",
+                    new SmartParam("@provider_id", id), new SmartParam("@practice_id", practiceId));
+            }
+        }
+
+        /// <summary>Stores the delegates with what each may do for the provider (userId: who saves them; the table keeps no author).</summary>
+        public void SaveProviderDelegates(List<UserData> delegates, string providerId, string practiceId, int userId)
+        {
+            Guid id;
+            if (!Guid.TryParse(providerId, out id))
+                return;
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                foreach (UserData d in delegates)
+                {
+                    client.ExecuteNonQuery("INSERT INTO prescriber_delegate (provider_id, practice_id, user_id, erx_ind, print_fax_ind) "
+                        + "VALUES (@provider_id, @practice_id, @user_id, @erx_ind, @print_fax_ind)",
+                        new SmartParam("@provider_id", id), new SmartParam("@practice_id", practiceId), new SmartParam("@user_id", d.UserId),
+                        new SmartParam("@erx_ind", d.CanErx ? "Y" : "N"), new SmartParam("@print_fax_ind", d.CanPrintFax ? "Y" : "N"));
+                }
+            }
         }
 
         public void Dispose()

@@ -14,6 +14,12 @@ namespace GalraNo.EMR.Data
         public string MiddleInitial { get; set; }
         public bool CanErx { get; set; }
         public bool CanPrintFax { get; set; }
+        /// <summary>The user's own rights (user_mstr.erx_ind, print_fax_ind): to send prescriptions electronically, to print or fax them.</summary>
+        public bool HasErxPermissions { get; set; }
+        public bool HasPrintFaxPermissions { get; set; }
+        /// <summary>The provider the user is linked to in the practice (as its name) and how (the relationship's text).</summary>
+        public string AssignedProvider { get; set; }
+        public string ProviderRelationship { get; set; }
     }
 }
 

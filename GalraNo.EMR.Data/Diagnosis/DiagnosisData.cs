@@ -4,7 +4,7 @@ using System.Collections.Generic;
 namespace GalraNo.EMR.Data.Diagnosis
 {
     /// <summary>A patient's ICD diagnosis (patient_diagnosis).</summary>
-    public interface IDiagnosisData
+    public partial interface IDiagnosisData
     {
         Guid Id { get; set; }
         string PersonId { get; set; }
@@ -52,7 +52,7 @@ namespace GalraNo.EMR.Data.Diagnosis
         int ModifyTimestampTimeZone { get; set; }
     }
 
-    public class DiagnosisData : IDiagnosisData
+    public partial class DiagnosisData : IDiagnosisData
     {
         public Guid Id { get; set; }
         public string PersonId { get; set; }

@@ -7,5 +7,6 @@ namespace GalraNo.EMR.Data.Medication
         public bool AllowAdd { get; set; }
         public bool AllowUpdate { get; set; }
         public bool AllowDelete { get; set; }
+        public bool AllowPrint { get; set; }
     }
 }

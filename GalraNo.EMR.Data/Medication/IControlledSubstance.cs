@@ -9,5 +9,7 @@ namespace GalraNo.EMR.Data.Medication
         string SearchedMedName { get; set; }
         bool IsControlledSubstance { get; set; }
         Guid PatientMedGuid { get; set; }
+        /// <summary>The prescription was signed (authenticated) for sending.</summary>
+        bool IsSigned { get; set; }
     }
 }

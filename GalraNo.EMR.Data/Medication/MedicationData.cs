@@ -109,6 +109,16 @@ namespace GalraNo.EMR.Data.Medication
     /// <summary>How a medication is prescribed.</summary>
     public class PrescriptionData
     {
+        /// <summary>Takes the quantity when MedicationData.ValidateQuantity accepts it (text allowed when allowNonNumeric).</summary>
+        public bool SetQuantity(string quantity, bool allowNonNumeric)
+        {
+            string error;
+            if (!MedicationData.ValidateQuantity(quantity, allowNonNumeric, out error, false))
+                return false;
+            Quantity = quantity;
+            return true;
+        }
+
         public bool SelectedGenericInd { get; set; }
         public bool Reprndc { get; set; }
         public string StartDate { get; set; }

@@ -56,16 +56,18 @@ namespace GalraNo.EMR.Data.Medication
     }
 
     /// <summary>Medication settings of the session (or of the given state: PersonId, EnterpriseId, PracticeId, UserId).</summary>
-    public interface IMedicationData
+    public partial interface IMedicationData
     {
         DrugInteractionPreference GetDIXPreference();
     }
 
-    public class MedicationDataBO : IMedicationData
+    public partial class MedicationDataBO : IMedicationData
     {
         private readonly string m_enterpriseId;
         private readonly string m_practiceId;
         private readonly string m_userId;
+        /// <summary>The state given (null: the session's); its PersonId is read only where a patient is needed.</summary>
+        private readonly object m_envState;
 
         public MedicationDataBO()
         {
@@ -79,6 +81,7 @@ namespace GalraNo.EMR.Data.Medication
             m_enterpriseId = envState.EnterpriseId;
             m_practiceId = envState.PracticeId;
             m_userId = envState.UserId;
+            m_envState = envState;
         }
 
         public MedicationDataBO(Type boType, dynamic envState) : this((object)envState)

@@ -153,5 +153,12 @@ namespace GalraNo.EMR.Data.Medication
                 classes.Add(new DeaClass(i + 1, string.Format(CultureInfo.InvariantCulture, "Schedule {0}", roman[i])));
             return classes;
         }
+
+        /// <summary>The schedule's name (GetDeaClasses' text); empty for a class id it does not list.</summary>
+        public static string GetDeaClassDescription(int deaClassId)
+        {
+            List<DeaClass> classes = GetDeaClasses();
+            return deaClassId >= 0 && deaClassId < classes.Count ? classes[deaClassId].Description : string.Empty;
+        }
     }
 }

@@ -6,7 +6,7 @@ using GalraNo.Data;
 namespace GalraNo.EMR.Data.Medication
 {
     /// <summary>A medication on the patient's list (patient_medication) as the drug-utilisation review sees it.</summary>
-    public class PatientMedication : MappableObject
+    public partial class PatientMedication : MappableObject
     {
         public PatientMedication() { }
 
@@ -106,7 +106,7 @@ namespace GalraNo.EMR.Data.Medication
     }
 
     /// <summary>Reads the patient's medication list.</summary>
-    public class PatientMedicationLoader
+    public partial class PatientMedicationLoader
     {
         internal const string C_SELECT = "SELECT uniq_id, person_id, enterprise_id, practice_id, brand_name, generic_name, generic_ind, hicl_seqno, ndc_id, "
             + "medication_name, stop_date FROM patient_medication WHERE person_id = @person_id AND enterprise_id = @enterprise_id";

@@ -84,7 +84,7 @@ namespace GalraNo.EMR.Data.Medication
                 if (table.Count == 0)
                     return null;
                 SmartRow row = table[0];
-                return new ProviderData
+                ProviderData provider = new ProviderData
                 {
                     Id = row["provider_id"].GetSysGuid(),
                     EnterpriseId = row["enterprise_id"].GetString(),
@@ -104,6 +104,8 @@ namespace GalraNo.EMR.Data.Medication
                     LastName = row["last_name"].GetString(),
                     MiddleName = row["middle_name"].GetString()
                 };
+                provider.LoadErxEnrollment();
+                return provider;
             }
         }
     }

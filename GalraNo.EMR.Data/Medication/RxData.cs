@@ -11,7 +11,13 @@ namespace GalraNo.EMR.Data.Medication
     public enum MED_STATUS { ACTIVE, eStopped, eCancelled, ePending, ePharmaStat }
 
     /// <summary>The kind of a prescription note (rx_note.note_type); 1 is the normal Rx comment.</summary>
-    public enum NoteType { evMedRxComment = 1, eStop = 2 }
+    public enum NoteType
+    {
+        evMedRxComment = 1, eStop = 2,
+        // The refill screens' notes (the pharmacist's request note, the prescriber's response note); no source
+        // numbers them: new values, uniqueness only.
+        Pharmacist = 3, Response = 4
+    }
 
     /// <summary>How a prescription goes to the pharmacy.</summary>
     public enum SendMethodEnum { None, Fax }
@@ -35,6 +41,14 @@ namespace GalraNo.EMR.Data.Medication
             Writer = writer;
         }
 
+        /// <summary>A copy of the note under another medication (a new note id).</summary>
+        public RxNote(string medicationId, RxNote note)
+            : this(medicationId, note.Type, note.Text, note.Title, note.NoteDate, note.Writer)
+        {
+            CreatedBy = note.CreatedBy;
+            ModifiedBy = note.ModifiedBy;
+        }
+
         public string NoteId { get; set; }
         public string MedicationID { get; set; }
         public NoteType Type { get; set; }
@@ -54,6 +68,30 @@ namespace GalraNo.EMR.Data.Medication
     /// <summary>Writes prescription notes (rx_note) and keeps the Rx comment in step with them.</summary>
     public class RxNotesDbHelper
     {
+        /// <summary>The notes of the medication, oldest first; null when the id is no id.</summary>
+        public RxNote[] GetNotes(string medicationId)
+        {
+            Guid id;
+            if (!Guid.TryParse(medicationId, out id))
+                return null;
+            ArrayList notes = new ArrayList();
+            using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
+            using (SmartDataTable table = new SmartDataTable("SELECT note_id, note_type, note_title, note_text, note_date, writer, created_by, modified_by "
+                + "FROM rx_note WHERE medication_id = @medication_id ORDER BY note_date", client, new SmartParam("@medication_id", id)))
+            {
+                foreach (SmartRow row in table)
+                {
+                    RxNote note = new RxNote(medicationId, (NoteType)row["note_type"].GetInt32(), row["note_text"].GetString(), row["note_title"].GetString(),
+                        row["note_date"].IsNull ? DateTime.MinValue : row["note_date"].GetDateTime(), row["writer"].GetString());
+                    note.NoteId = row["note_id"].GetString();
+                    note.CreatedBy = row["created_by"].GetInt32Safe();
+                    note.ModifiedBy = row["modified_by"].GetInt32Safe();
+                    notes.Add(note);
+                }
+            }
+            return RxNote.BuildArray(notes);
+        }
+
         /// <summary>Stores the medication's notes not stored yet.</summary>
         public void AddNotesToMedication(MedicationData medData, string userId)
         {
@@ -289,11 +327,27 @@ namespace GalraNo.EMR.Data.Medication
     public class PharmacyDataDbHelper : IPharmacyDataDbHelper
     {
         private static readonly PharmacyDataDbHelper s_instance = new PharmacyDataDbHelper();
-        public static IPharmacyDataDbHelper Instance { get { return s_instance; } }
+        public static PharmacyDataDbHelper Instance { get { return s_instance; } }
 
         public static string GetPharmacyMstrColumnsForSELECT()
         {
             return "pharmacy_id, name, address_line_1, address_line_2, city, state, zip, phone, fax, ncpdp_id, npi, pharmacy_model ";
+        }
+
+        /// <summary>The same columns, each qualified by the table alias ("pm.pharmacy_id, pm.name, ...").</summary>
+        public static string GetPharmacyMstrColumnsForSELECT(string tableAlias)
+        {
+            string[] columns = GetPharmacyMstrColumnsForSELECT().Split(',');
+            for (int i = 0; i < columns.Length; i++)
+                columns[i] = tableAlias + "." + columns[i].Trim();
+            return string.Join(", ", columns) + " ";
+        }
+
+        /// <summary>The system pharmacy mapped to the e-prescribing pharmacy of that NCPDP id; null when there is none.</summary>
+        public PharmacyData GetMappedSystemPharmacyFromErxPharmacy(string ncpdpId)
+        {
+            PharmacyData erxPharmacy = GetErxPharmacyDataByNCPDP(ncpdpId);
+            return erxPharmacy == null ? null : GetMappedSystemPharmacyFromErxPharmacy(erxPharmacy);
         }
 
         private const string C_ERX_COLUMNS = "ncpdp_id, name, address_line_1, address_line_2, city, state, zip, phone, fax, npi, pharmacy_model, "

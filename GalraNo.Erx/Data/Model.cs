@@ -24,6 +24,8 @@ namespace GalraNo.Erx.Data
         public string MessageID = string.Empty;
         public string RelatesToMessageID = string.Empty;
         public string PrescriberOrderNumber = string.Empty;
+        /// <summary>The pharmacy's prescription reference number.</summary>
+        public string RxReferenceNumber = string.Empty;
         public DateTime SentTime = Utility.DefaultDate();
         public string LoginID = string.Empty;
         public string Password = string.Empty;
@@ -55,6 +57,12 @@ namespace GalraNo.Erx.Data
             ID = id;
             IDType = idType;
         }
+
+        /// <summary>The id type as a label.</summary>
+        public string IDTypeString
+        {
+            get { return IDType.ToString(); }
+        }
     }
 
     public class Name
@@ -62,6 +70,12 @@ namespace GalraNo.Erx.Data
         public string LastName = string.Empty;
         public string FirstName = string.Empty;
         public string MiddleName = string.Empty;
+
+        /// <summary>"First Middle Last" without empty parts; empty when no part is set.</summary>
+        public override string ToString()
+        {
+            return string.Join(" ", new List<string> { FirstName, MiddleName, LastName }.FindAll(p => !string.IsNullOrEmpty(p)).ToArray());
+        }
     }
 
     public class Address
@@ -81,6 +95,7 @@ namespace GalraNo.Erx.Data
         public DateTime DateOfBirth = Utility.DefaultDate();
         public Address Address = new Address();
         public ContactNumberCollection ContactNumbers = new ContactNumberCollection();
+        public string EMailAddress = string.Empty;
     }
 
     public class Prescriber
@@ -92,6 +107,8 @@ namespace GalraNo.Erx.Data
         public ContactNumberCollection ContactNumbers = new ContactNumberCollection();
         public string Specialty = string.Empty;
         public string SpecialtyCode = string.Empty;
+        /// <summary>The prescriber's agent who sent the message for the prescriber.</summary>
+        public Name AgentName = new Name();
     }
 
     public class Pharmacy
@@ -100,6 +117,10 @@ namespace GalraNo.Erx.Data
         public string StoreName = string.Empty;
         public Address Address = new Address();
         public List<ContactNumber> ContactNumbers = new List<ContactNumber>();
+        public string EMailAddress = string.Empty;
+        public Name Pharmacist = new Name();
+        public Name PharmacistAgent = new Name();
+        public string Specialty = string.Empty;
     }
 
     public class DrugCoded
@@ -108,12 +129,27 @@ namespace GalraNo.Erx.Data
         /// <summary>The drug database's code and its qualifier.</summary>
         public string DrugDBCode = string.Empty;
         public string DrugDBCodeQualifier = string.Empty;
+        public string Strength = string.Empty;
+        public CodedDrug.enumDEASchedule DEASchedule = CodedDrug.enumDEASchedule.None;
+    }
+
+    /// <summary>Coded drug values of a SCRIPT medication.</summary>
+    public class CodedDrug
+    {
+        /// <summary>DEA schedule of the drug (the message's C1..C5; None = not scheduled or not given).</summary>
+        public enum enumDEASchedule
+        {
+            None, I, II, III, IV, V,
+            // The same schedules as the other version of the refill screens names them.
+            Schedule_I = I, Schedule_II = II, Schedule_III = III, Schedule_IV = IV, Schedule_V = V
+        }
     }
 
     public class Quantity
     {
         public string Value = string.Empty;
         public string PotencyUnitCode = string.Empty;
+        public string Qualifier = string.Empty;
 
         public override string ToString()
         {
@@ -125,6 +161,12 @@ namespace GalraNo.Erx.Data
     {
         public enumSureScriptRefillType RefillType = enumSureScriptRefillType.R;
         public string Quantity = string.Empty;
+
+        /// <summary>The refill type as the message's Qualifier writes it ("R", "PRN", ...).</summary>
+        public string RefillTypeXmlStr
+        {
+            get { return RefillType.ToString(); }
+        }
     }
 
     public class Medication
@@ -139,6 +181,52 @@ namespace GalraNo.Erx.Data
         public bool SubstitutionAllowed;
         public DateTime WrittenDate = Utility.DefaultDate();
         public DateTime LastFillDate = Utility.DefaultDate();
+        public DateTime EffectiveDate = Utility.DefaultDate();
+        public DateTime ExpirationDate = Utility.DefaultDate();
+        public DateTime PeriodEnd = Utility.DefaultDate();
+        public DateTime DeliveredOnDate = Utility.DefaultDate();
+        public DateTime DateValidated = Utility.DefaultDate();
+        public DateTime SoldDate = Utility.DefaultDate();
+        public DiagnosisCollection Diagnoses = new DiagnosisCollection();
+        public DrugCoverageStatus DrugCoverageStatusCode = new DrugCoverageStatus();
+    }
+
+    /// <summary>A diagnosis of a SCRIPT medication: who supplied it and its primary and secondary codes.</summary>
+    public class Diagnosis
+    {
+        public enum enumClinicalInformationQualifier { None, Prescriber, Pharmacy }
+
+        public enumClinicalInformationQualifier ClinicalInformationQualifier = enumClinicalInformationQualifier.None;
+        public DiagnosisCode Primary = new DiagnosisCode();
+        public DiagnosisCode Secondary = new DiagnosisCode();
+    }
+
+    /// <summary>One code of a diagnosis and its qualifier (code system).</summary>
+    public class DiagnosisCode
+    {
+        public string Qualifier = string.Empty;
+        public string Value = string.Empty;
+    }
+
+    public class DiagnosisCollection : List<Diagnosis>
+    {
+    }
+
+    /// <summary>The coverage status codes of a SCRIPT medication, one flag each.</summary>
+    public class DrugCoverageStatus
+    {
+        public bool DEAIFR;
+        public bool ControlledSubstance;
+        public bool CompoundDrug;
+        public bool Supplies;
+        public bool Preferred;
+        public bool Approved;
+        public bool PriorAuthorizationRequired;
+        public bool NonFormulary;
+        public bool NotReimbursed;
+        public bool DifferentialCoPay;
+        public bool Unknown;
+        public bool StepTherapyRequired;
     }
 
     /// <summary>The medication a pharmacy dispensed, as a refill request names it, with the prescriber who wrote it.</summary>
@@ -146,6 +234,17 @@ namespace GalraNo.Erx.Data
     {
         public string MedName = string.Empty;
         public Prescriber Prescriber = new Prescriber();
+        public Pharmacy Pharmacy = new Pharmacy();
+
+        /// <summary>Key of one dispensing (drug, fill date, quantity, prescriber, pharmacy): the same dispensing reported twice has the same key.</summary>
+        public string HashValue
+        {
+            get
+            {
+                return string.Join("|", new string[] { DrugCoded.ProductCode, DrugDescription, LastFillDate.ToString("yyyyMMdd"), Quantity.Value,
+                    Prescriber.Name.ToString(), Pharmacy.StoreName });
+            }
+        }
     }
 
     /// <summary>The answer carried by a refill response or a fill request.</summary>
@@ -153,6 +252,13 @@ namespace GalraNo.Erx.Data
     {
         public enumSureScriptsRefillStatus Response = enumSureScriptsRefillStatus.Approved;
         public string Note = string.Empty;
+        public enumSureScriptsDenyReason DenyReason = enumSureScriptsDenyReason.None;
+
+        /// <summary>The refill was approved (with or without changes).</summary>
+        public bool Approved
+        {
+            get { return Response == enumSureScriptsRefillStatus.Approved || Response == enumSureScriptsRefillStatus.ApprovedWithChanges; }
+        }
     }
 
     /// <summary>A Status, Error or Verify message (and the base of every message's header).</summary>
@@ -177,6 +283,9 @@ namespace GalraNo.Erx
         public Prescriber Prescriber = new Prescriber();
         public Pharmacy Pharmacy = new Pharmacy();
         public Medication MedicationPrescribed = new Medication();
+        /// <summary>The prescriber's supervisor, when the message names one.</summary>
+        public Prescriber Supervisor = new Prescriber();
+        public List<BenefitsCoordination> BenefitsCoordination = new List<BenefitsCoordination>();
     }
 
     public class RxRefillRequest : NewRxRequest
@@ -187,6 +296,7 @@ namespace GalraNo.Erx
     public class RxRefillResponse : NewRxRequest
     {
         public ApprovalStatus ApprovalStatus = new ApprovalStatus();
+        public Medication MedicationDispensed = new Medication();
     }
 
     public class RxFillRequest : NewRxRequest
@@ -195,8 +305,10 @@ namespace GalraNo.Erx
     }
 
     /// <summary>The active span and service level of a prescriber in the directory.</summary>
-    public class DirectoryInfo
+    public class DirectoryInformation
     {
+        public string AccountID = string.Empty;
+        public string PortalID = string.Empty;
         public string ServiceLevel = string.Empty;
         public DateTime ActiveStartTime = Utility.DefaultDate();
         public DateTime ActiveEndTime = Utility.DefaultDate();
@@ -206,7 +318,7 @@ namespace GalraNo.Erx
     {
         public RoutingInfo Header = new RoutingInfo();
         public Prescriber Prescriber = new Prescriber();
-        public DirectoryInfo DirecotryInfo = new DirectoryInfo();
+        public DirectoryInformation DirecotryInfo = new DirectoryInformation();
     }
 
     public class PrescriberEnrollmentResponse : PrescriberEnrollmentRequest
@@ -216,6 +328,7 @@ namespace GalraNo.Erx
     public class ResponseStatus
     {
         public bool Approved;
+        public string Note = string.Empty;
         /// <summary>The reason code of the approval (AQ: more history to fetch).</summary>
         public string ApprovalReasonCode = string.Empty;
     }
@@ -259,6 +372,8 @@ namespace GalraNo.Erx
     {
         /// <summary>What the update asks of the directory (add or update, delete, or confirm receipt).</summary>
         public enumBroadcastActionCode BroadcastActionCode = enumBroadcastActionCode.UpdateOrAddRequest;
+        /// <summary>The service levels the update gives the prescriber (their sum, as text).</summary>
+        public string TransactionSupport = string.Empty;
     }
 }
 
@@ -270,6 +385,11 @@ namespace GalraNo.Erx.Data
         public string PayerID = string.Empty;
         public string PayerName = string.Empty;
         public string CardholderID = string.Empty;
+        public Name CardholderName = new Name();
+        public string GroupID = string.Empty;
+        public string PBMMemberID = string.Empty;
+        public string Consent = string.Empty;
+        public List<Identification> PayerIDs = new List<Identification>();
         public DateTime EffectiveDate = Utility.DefaultDate();
         public DateTime ExpirationDate = Utility.DefaultDate();
     }

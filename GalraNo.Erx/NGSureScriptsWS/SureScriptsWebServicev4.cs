@@ -31,5 +31,24 @@ namespace GalraNo.Erx.NGSureScriptsWS
         {
             return (DataSet)Invoke("SearchForPharmacy", new object[] { SiteID, PharmacyName, NCPDP, PhoneNumber, FaxNumber, ZipCode, Radius, City, State })[0];
         }
+
+        /// <summary>The directory's pharmacy of the NCPDP id (in Data); true when the service answered.</summary>
+        [SoapDocumentMethod("http://tempuri.org/GetPharmacyByNCPDP")]
+        public bool GetPharmacyByNCPDP(string SiteID, ref DataSet Data, ref string NCPDP)
+        {
+            object[] results = Invoke("GetPharmacyByNCPDP", new object[] { SiteID, Data, NCPDP });
+            Data = (DataSet)results[1];
+            NCPDP = (string)results[2];
+            return (bool)results[0];
+        }
+
+        /// <summary>Sends the messages of Data (one row each) and gets back their answers; the number of messages taken.</summary>
+        [SoapDocumentMethod("http://tempuri.org/UploadData")]
+        public int UploadData(string SiteID, ref DataSet Data)
+        {
+            object[] results = Invoke("UploadData", new object[] { SiteID, Data });
+            Data = (DataSet)results[1];
+            return (int)results[0];
+        }
     }
 }

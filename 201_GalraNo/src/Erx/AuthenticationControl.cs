@@ -8,6 +8,7 @@ using GalraNo.DataAccess;
 using GalraNo.Dialogs;
 using GalraNo.EMR.Data.Medication;
 using GalraNo.Shared.Authentication;
+using ErrorMessageBox = GalraNo.EMR.PatientEducation.ErrorMessageBox;
 using AuditTypeEnum = GalraNo.DataAccess.ePCSAudit.AuditTypeEnum;
 
 namespace GalraNo.Erx

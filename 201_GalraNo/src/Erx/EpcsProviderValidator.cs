@@ -229,7 +229,7 @@ namespace GalraNo.Erx
 						);
 					}
 
-					GalraNo.Dialogs.ErrorMessageBox.Show(result.SimpleErrorMessage, sMsgBoxHeader, "", true, new string[] { result.DetailedErrorMessage }, null);
+					GalraNo.EMR.PatientEducation.ErrorMessageBox.Show(result.SimpleErrorMessage, sMsgBoxHeader, "", true, new string[] { result.DetailedErrorMessage }, null);
 
 					return false;
 

@@ -145,13 +145,13 @@ namespace GalraNo.Erx
 				// is empty, the text is looked up from its code.
 				if (record.ResponseType == enumSureScriptsMessageType.ERROR)
 				{
-					if (string.IsNullOrEmpty(((MessageStatus)record.ResponseObject).Description))
+					if (string.IsNullOrEmpty(((CommunicationMessage)record.ResponseObject).Description))
 					{
-						strError = Utility.GetErrorDescription(((MessageStatus)record.ResponseObject).DescriptionCode);
+						strError = Utility.GetErrorDescription(((CommunicationMessage)record.ResponseObject).DescriptionCode);
 					}
 					else
 					{
-						strError = ((MessageStatus)record.ResponseObject).Description;
+						strError = ((CommunicationMessage)record.ResponseObject).Description;
 					}
 
 					this.lblStatus.Text = "Error";

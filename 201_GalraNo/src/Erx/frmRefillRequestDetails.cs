@@ -1787,7 +1787,7 @@ namespace GalraNo.Erx {
 
                                         // The provider update reader takes no schema argument,
                                         // unlike the other readers.
-                                        LanteToProviderUpdateRequestReader lanteToProviderUpdateRequestReader = new LanteToProviderUpdateRequestReader();
+                                        LanteToProviderUpdateReader lanteToProviderUpdateRequestReader = new LanteToProviderUpdateReader();
                                         lanteToProviderUpdateRequest = lanteToProviderUpdateRequestReader.GetLanteToProviderUpdateRequest(msXMLMessage);
 
                                         patientData = null;
@@ -1866,13 +1866,13 @@ namespace GalraNo.Erx {
                         // Any value other than Male or Female, including an undefined one, is
                         // shown as Unknown.
                         switch (patientData.Gender) {
-                            case enumSureScriptsGender.Male: {
+                            case enumGender._M: {
 
                                     this.lblGender.Text = "Male";
                                     break;
                                 }
 
-                            case enumSureScriptsGender.Female: {
+                            case enumGender._F: {
 
                                     this.lblGender.Text = "Female";
                                     break;

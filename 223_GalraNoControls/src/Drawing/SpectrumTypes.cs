@@ -17,6 +17,11 @@ namespace GalraNo.Controls.Drawing
         /// <summary>The name the provider search dialog (142) gives Centered.</summary>
         InnerCenter = Centered,
         /// <summary>A plain blend from corner to corner (the direction is the gradient mode's): Linear's.</summary>
-        Corner_BL_To_TR = Linear
+        Corner_BL_To_TR = Linear,
+        /// <summary>The names the EHR screens (201) give: a plain blend (Linear's), the user's own relative arrays
+        /// (Custom's), a blend to the centre (Centered's).</summary>
+        Vertical = Linear,
+        Relative = Custom,
+        DiagonalLeftToRightCenter = Centered
     }
 }

@@ -28,6 +28,11 @@ namespace GalraNo.Controls.MacControls
         public Color HoverInnerStopColor { get; set; } = Color.White;
         public Color HoverOuterStartColor { get; set; } = Color.White;
         public Color HoverOuterStopColor { get; set; } = Color.White;
+        /// <summary>The colours when the mouse is not over the button (inner: none while Empty).</summary>
+        public Color DefaultOuterStartColor { get; set; } = SystemColors.ControlLightLight;
+        public Color DefaultOuterStopColor { get; set; } = SystemColors.Control;
+        public Color DefaultInnerStartColor { get; set; } = Color.Empty;
+        public Color DefaultInnerStopColor { get; set; } = Color.Empty;
 
         protected override void OnMouseEnter(System.EventArgs e)
         {
@@ -59,8 +64,8 @@ namespace GalraNo.Controls.MacControls
             int radius = System.Math.Max(1, System.Math.Min(CornerRadius, System.Math.Min(rect.Width, rect.Height)));
             using (var path = RoundedPath(rect, radius))
             {
-                var start = m_hover ? HoverOuterStartColor : SystemColors.ControlLightLight;
-                var stop = m_hover ? HoverOuterStopColor : SystemColors.Control;
+                var start = m_hover ? HoverOuterStartColor : DefaultOuterStartColor;
+                var stop = m_hover ? HoverOuterStopColor : DefaultOuterStopColor;
                 using (var brush = new LinearGradientBrush(rect, start, stop, LinearGradientMode.Vertical))
                 {
                     g.FillPath(brush, path);
@@ -69,6 +74,13 @@ namespace GalraNo.Controls.MacControls
                 if (m_hover && inner.Width > 0)
                 {
                     using (var brush = new LinearGradientBrush(inner, HoverInnerStartColor, HoverInnerStopColor, LinearGradientMode.Vertical))
+                    {
+                        g.FillRectangle(brush, inner);
+                    }
+                }
+                else if (!m_hover && inner.Width > 0 && DefaultInnerStartColor != Color.Empty && DefaultInnerStopColor != Color.Empty)
+                {
+                    using (var brush = new LinearGradientBrush(inner, DefaultInnerStartColor, DefaultInnerStopColor, LinearGradientMode.Vertical))
                     {
                         g.FillRectangle(brush, inner);
                     }

@@ -68,6 +68,12 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
             return list;
         }
 
+        /// <summary>Writes the findings to the DUR audit under a new audit id (see DrugInteractionProblemSaver).</summary>
+        public bool SaveInteractions(List<DrugInteractionProblem> problems, ref string auditId, ref int auditMask)
+        {
+            return new DrugInteractionProblemSaver().Save(problems, ref auditId, ref auditMask);
+        }
+
         /// <summary>One dur_audit row a contraindication found.</summary>
         public void AddDiagnosisDURAudit(IEnumerable<Contraindication> contraindications, int userId)
         {

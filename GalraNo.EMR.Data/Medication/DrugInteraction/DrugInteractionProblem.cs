@@ -15,7 +15,13 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
             EQ_ENTERPRISE = 2,
             ConditionContraindication = 3,
             UseOtherAllergyVerificationPreferences = 4,
-            VaccineDosageEntry = 5
+            VaccineDosageEntry = 5,
+            // The callers of part 201 name these too; no source gives their numbers: new values, uniqueness only.
+            RX = 6,
+            DialogDurCheck = 7,
+            VaccineDurCheck = 8,
+            MedicationEscrip = 9,
+            ICD9CM = 10
         }
 
         /// <summary>DAT drug-allergy, DAC drug-condition (contraindication), DDI drug-drug, DUP duplicate therapy.</summary>
@@ -30,8 +36,20 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
         public enum eProblemEventType
         {
             Medication,
-            DAI_ALLERGY,
-            DAI_CONTRAINDICATION
+            // No source numbers these three; they stay apart from the DUR type numbers below.
+            DAI_ALLERGY = 101,
+            DAI_CONTRAINDICATION = 102,
+            // The DUR suppression types as part 201 stores and reads them (1 drug-drug, 2 drug-allergy,
+            // 4 drug-problem, 11 pediatric, 12 geriatric).
+            DrugToDrug = 1,
+            DrugToAllergy = 2,
+            DrugToProblem = 4,
+            Pediatric = 11,
+            Geriatric = 12,
+            // Named by part 201 too; no source gives their numbers: new values, uniqueness only.
+            DrugCancellation = 103,
+            NotSet = 104,
+            Unknown = 105
         }
 
         /// <summary>What the finding is about: the Contraindication, DAM or PatientMedication.</summary>
@@ -73,6 +91,17 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
         public string PracticeID { get; set; }
         public DateTime EndDate { get; set; }
         public string MedicationId { get; set; }
+        public int GcnSeqno { get; set; }
+        /// <summary>The condition's diagnosis id in the drug database.</summary>
+        public int DXID { get; set; }
+        /// <summary>The condition is a SNOMED concept (not an ICD code).</summary>
+        public bool IsSnomed { get; set; }
+
+        /// <summary>The warning text for the drug and the named condition.</summary>
+        public string Warning(string conditionDescription)
+        {
+            return string.Format("{0}: {1} ({2})", string.IsNullOrEmpty(BrandName) ? MedicationName : BrandName, Description, conditionDescription);
+        }
 
         /// <summary>Whether the user's preferences show it: with levels in use, only up to the direct (NavCode 1) or related level.</summary>
         public bool Display(GalraNo.EMR.Data.Medication.Preference.DrugInteractionPreference prefs)
@@ -91,6 +120,14 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
         public int SeverityLevel { get; set; }
         public string Cause { get; set; }
         public string Warning { get; set; }
+        /// <summary>The interaction's code in the drug database (the DUR suppression key).</summary>
+        public int DrugInteractionCode { get; set; }
+        public string Description { get; set; }
+        /// <summary>The severity level (same as SeverityLevel).</summary>
+        public int Level { get { return SeverityLevel; } set { SeverityLevel = value; } }
+        public int MonoID { get; set; }
+        public string MonographTitle { get; set; }
+        public string Monograph { get; set; }
 
         /// <summary>Shown up to the user's drug-drug severity level (1 most severe).</summary>
         public bool Display(GalraNo.EMR.Data.Medication.Preference.DrugInteractionPreference prefs)
@@ -104,6 +141,9 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
     {
         public string Cause { get; set; }
         public int SeverityLevel { get; set; }
+        public int MonographID { get; set; }
+        public string MonographTitle { get; set; }
+        public string Monograph { get; set; }
     }
 
     /// <summary>An allergy of the patient a finding rests on.</summary>
@@ -117,6 +157,19 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
     public class PediatricPrecaution : MappableObject
     {
         public int SeverityLevel { get; set; }
+        public int Code { get; set; }
+        public string Description { get; set; }
+        /// <summary>Short description (the same text as Description).</summary>
+        public string Desc { get { return Description; } }
+        public string Precaution { get; set; }
+        public string Comment { get; set; }
+        /// <summary>Youngest and oldest age the precaution applies to, in days.</summary>
+        public int MinAge { get; set; }
+        public int MaxAge { get; set; }
+        public int MinAgeInMonths { get { return MinAge / 30; } }
+        public int MaxAgeInMonths { get { return MaxAge / 30; } }
+        public int MinAgeInYears { get { return MinAge / 365; } }
+        public int MaxAgeInYears { get { return MaxAge / 365; } }
 
         public bool Display(GalraNo.EMR.Data.Medication.Preference.DrugInteractionPreference prefs)
         {
@@ -128,6 +181,28 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
     public class GeriatricPrecaution : MappableObject
     {
         public int SeverityLevel { get; set; }
+        public int Code { get; set; }
+        public string Description { get; set; }
+        public string Comment { get; set; }
+        /// <summary>The organ systems the drug may affect in the elderly.</summary>
+        public bool RnlFlag { get; set; }
+        public bool HepFlag { get; set; }
+        public bool CardFlag { get; set; }
+        public bool PulmFlag { get; set; }
+        public bool NeurFlag { get; set; }
+        public bool EndFlag { get; set; }
+        /// <summary>The flags as the grid shows them: "X" when set.</summary>
+        public string RnlMark { get { return Mark(RnlFlag); } }
+        public string HepMark { get { return Mark(HepFlag); } }
+        public string CardMark { get { return Mark(CardFlag); } }
+        public string PulmMark { get { return Mark(PulmFlag); } }
+        public string NeurMark { get { return Mark(NeurFlag); } }
+        public string EndMark { get { return Mark(EndFlag); } }
+
+        private static string Mark(bool flag)
+        {
+            return flag ? "X" : string.Empty;
+        }
 
         public bool Display(GalraNo.EMR.Data.Medication.Preference.DrugInteractionPreference prefs)
         {

@@ -12,7 +12,7 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
     /// Screens one medication against the patient's active medications (and the ones being prescribed with it):
     /// drug-drug interactions (drug_interaction) and duplicate therapy (same ingredient list).
     /// </summary>
-    public class DrugInteractionValidation
+    public partial class DrugInteractionValidation
     {
         private readonly string m_enterpriseId;
         private readonly string m_practiceId;
@@ -183,6 +183,21 @@ namespace GalraNo.EMR.Data.Medication.DrugInteraction
     /// <summary>Allergen entries (drug_allergy_mstr) of a medication's ingredients.</summary>
     public class DAMLoader
     {
+        /// <summary>The allergen entries of the medication names' drugs (each entry once).</summary>
+        public List<DAM> GetAllergyInteractionsbyMedNameID(List<int> medNameIdList)
+        {
+            List<DAM> list = new List<DAM>();
+            foreach (int hiclSeqNo in new MedicationDbHelper().GetHiclSeqfromMedNameIds(medNameIdList))
+            {
+                foreach (DAM dam in GetMedicationDAMList(hiclSeqNo))
+                {
+                    if (!list.Exists(d => d.DAM_ID == dam.DAM_ID))
+                        list.Add(dam);
+                }
+            }
+            return list;
+        }
+
         public List<DAM> GetMedicationDAMList(int hiclSeqNo)
         {
             List<DAM> list = new List<DAM>();

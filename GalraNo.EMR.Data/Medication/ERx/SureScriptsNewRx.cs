@@ -14,7 +14,7 @@ namespace GalraNo.EMR.Data.Medication.ERx
     /// and queues it for the export processor (surescripts_msg_export, status P) with a row in the
     /// message history. SubmitERxCancel sends the same content as a CancelRx.
     /// </summary>
-    public class SureScriptsNewRx
+    public partial class SureScriptsNewRx
     {
         private const string Ns = "http://www.surescripts.com/messaging";
         private readonly XmlDocument m_doc = new XmlDocument();

@@ -28,6 +28,22 @@ namespace GalraNo.EMR.Data.Medication.Preference
         public bool IncludeStoppedToday { get; set; }
         public bool EnterpriseDURPref { get; set; }
         public bool PracticeSuppressDUR { get; set; }
+        /// <summary>The user may suppress findings (with the practice's and the security right's leave).</summary>
+        public bool UsersSuppressDUR { get; set; }
+        /// <summary>Cancelling the review asks for confirmation (and a reason) instead of auditing the cancel at once.</summary>
+        public bool ShowDURCancelAudit { get; set; }
+        /// <summary>The review is of a vaccine (set by the caller).</summary>
+        public bool IsDURCheckForVaccine { get; set; }
+
+        /// <summary>At least one check is switched on.</summary>
+        public bool PerformValidation
+        {
+            get
+            {
+                return CheckContraIndication || CheckDrug2Allergy || CheckDrug2Drug || CheckDuplicateMedication || CheckOBTADOR
+                    || CheckLabInteraction || CheckUDA || CheckPediatricPrecautions || CheckGeriatricPrecautions;
+            }
+        }
         /// <summary>Lowest severity level at which a finding of that kind is marked "Suspend" when findings are suppressed.</summary>
         public int minSuppressProblemDURlvl { get; set; }
         public int minSuppressDrugDURlvl { get; set; }
@@ -38,6 +54,12 @@ namespace GalraNo.EMR.Data.Medication.Preference
     /// <summary>Reads the DUR settings from the user's preference items (user_pref, names "dur_*").</summary>
     public class PreferenceLoader
     {
+        /// <summary>Whether the user is warned when a refill renews a medication inactive in the chart ("1" or unset: yes).</summary>
+        public static bool GetRefillInactiveMedAlertPreference(int userId)
+        {
+            return new Preferences(userId.ToString()).Value(Preferences.Pref.ePrescribing.refill_inactive_med_alert, "1") == "1";
+        }
+
         /// <summary>Whether a quantity may be text ("1": yes).</summary>
         public static bool GetAllowNonNumericQuantityPreference()
         {
@@ -84,7 +106,9 @@ namespace GalraNo.EMR.Data.Medication.Preference
                 minSuppressPedDURlvl = i("dur_min_suppress_pediatric_level", 99),
                 minSuppressGerDURlvl = i("dur_min_suppress_geriatric_level", 99),
                 EnterpriseDURPref = b("dur_enterprise", false),
-                PracticeSuppressDUR = b("dur_practice_suppress", false)
+                PracticeSuppressDUR = b("dur_practice_suppress", false),
+                UsersSuppressDUR = b("dur_user_suppress", false),
+                ShowDURCancelAudit = b("dur_show_cancel_audit", false)
             };
         }
     }

@@ -12,6 +12,8 @@ namespace GalraNo.EMR.Data.Medication.Sig
         public string GenericName { get; set; }
         public int HICL_SeqNo { get; set; }
         public int GCN_SeqNo { get; set; }
+        /// <summary>The federal DEA schedule (0: not scheduled).</summary>
+        public int DEA_ID { get; set; }
     }
 
     /// <summary>Reads drug products.</summary>
@@ -21,7 +23,7 @@ namespace GalraNo.EMR.Data.Medication.Sig
         public Medication GetByNDC_ID(string ndcId)
         {
             using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
-            using (SmartDataTable table = new SmartDataTable("SELECT ndc_id, medid, brand_name, generic_name, hicl_seqno, gcn_seqno FROM drug_mstr WHERE ndc_id = @ndc_id",
+            using (SmartDataTable table = new SmartDataTable("SELECT ndc_id, medid, brand_name, generic_name, hicl_seqno, gcn_seqno, dea_id FROM drug_mstr WHERE ndc_id = @ndc_id",
                 client, new SmartParam("@ndc_id", ndcId ?? string.Empty)))
             {
                 if (table.Count == 0)
@@ -30,7 +32,8 @@ namespace GalraNo.EMR.Data.Medication.Sig
                 return new Medication
                 {
                     NDC_ID = r["ndc_id"].GetString(), MedID = r["medid"].GetString(), BrandName = r["brand_name"].GetString(),
-                    GenericName = r["generic_name"].GetString(), HICL_SeqNo = r["hicl_seqno"].GetInt32Safe(), GCN_SeqNo = r["gcn_seqno"].GetInt32Safe()
+                    GenericName = r["generic_name"].GetString(), HICL_SeqNo = r["hicl_seqno"].GetInt32Safe(), GCN_SeqNo = r["gcn_seqno"].GetInt32Safe(),
+                    DEA_ID = r["dea_id"].GetInt32Safe()
                 };
             }
         }

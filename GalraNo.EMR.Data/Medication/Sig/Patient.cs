@@ -10,6 +10,7 @@ namespace GalraNo.EMR.Data.Medication.Sig
         public string PatientID { get; set; }
         public string FirstName { get; set; }
         public string LastName { get; set; }
+        public string MiddleName { get; set; }
         public string Sex { get; set; }
         public string DateOfBirth { get; set; }
     }
@@ -20,14 +21,14 @@ namespace GalraNo.EMR.Data.Medication.Sig
         /// <summary>The person of that id, or null.</summary>
         public Patient GetByPersonID(string personId)
         {
-            return Load("SELECT person_id, first_name, last_name, sex, date_of_birth FROM person WHERE person_id = @person_id",
+            return Load("SELECT person_id, first_name, last_name, middle_name, sex, date_of_birth FROM person WHERE person_id = @person_id",
                 new SmartParam("@person_id", personId));
         }
 
         /// <summary>The person of that id registered at the practice, or null.</summary>
         public Patient GetByPersonID(string personId, string practiceId)
         {
-            return Load("SELECT person_id, first_name, last_name, sex, date_of_birth FROM person WHERE person_id = @person_id AND practice_id = @practice_id",
+            return Load("SELECT person_id, first_name, last_name, middle_name, sex, date_of_birth FROM person WHERE person_id = @person_id AND practice_id = @practice_id",
                 new SmartParam("@person_id", personId), new SmartParam("@practice_id", practiceId));
         }
 
@@ -43,6 +44,7 @@ namespace GalraNo.EMR.Data.Medication.Sig
                 {
                     PatientID = row["person_id"].GetString(),
                     FirstName = row["first_name"].GetString(),
+                    MiddleName = row["middle_name"].GetString(),
                     LastName = row["last_name"].GetString(),
                     Sex = row["sex"].GetString(),
                     DateOfBirth = row["date_of_birth"].GetString()

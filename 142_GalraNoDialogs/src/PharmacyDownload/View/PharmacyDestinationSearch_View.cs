@@ -10,7 +10,9 @@ namespace GalraNo.Dialogs.PharmacyDownload.View
     /// <summary>Which pharmacies a destination search offers. Only Generic (every pharmacy) is named by the callers.</summary>
     public enum DestinationPharmacySearchTypeEnum
     {
-        Generic
+        Generic,
+        // The ERx status screen (201) asks for a search by text; no source numbers it: new value, uniqueness only.
+        StringSearch
     }
 
     /// <summary>

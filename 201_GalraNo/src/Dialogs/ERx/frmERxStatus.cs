@@ -1375,7 +1375,7 @@ namespace GalraNo.Dialogs.ERx
 		{
 			try
 			{
-				using (SelectProviderForm frm = new SelectProviderForm(msEnterpriseID, msPracticeID, false, GalraNo.EMR.Shared.SelectProviderForm.enumSearchMode.ByActiveInactivePracticeStaff))
+				using (SelectProviderForm frm = new SelectProviderForm(msEnterpriseID, msPracticeID, false, SelectProviderForm.enumSearchMode.All))
 				{
 					frm.MultiSelect = false;
 					if (frm.ShowDialog(this) == DialogResult.OK && frm.SearchResults != null)

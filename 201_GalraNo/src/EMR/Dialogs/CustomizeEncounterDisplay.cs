@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using GalraNo.Data;
 using System.Collections;
 using GalraNo.Core.Configuration;
+using GalraNo.EMR.Data;
 
 namespace GalraNo.EMR.Dialogs
 {

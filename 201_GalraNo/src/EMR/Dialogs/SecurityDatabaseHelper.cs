@@ -7,6 +7,7 @@ namespace GalraNo.EMR.Dialogs
     using GalraNo.Data;
     using GalraNo.EMR.Data;
     using GalraNo.EMR.Dialogs.Documents;
+using NGDB = GalraNo.Data.NGDB;
 
     internal class SecurityDatabaseHelper
     {

@@ -260,6 +260,10 @@ namespace GalraNo.Erx.SureScripts
                 this.m_UnEnrollDate = value;
             }
         }
+        /// <summary>Who added and last changed the row (the record-keeping columns).</summary>
+        public int CreatedBy { get; set; }
+        public int ModifiedBy { get; set; }
+
         public string PartnerAccount
         {
             get

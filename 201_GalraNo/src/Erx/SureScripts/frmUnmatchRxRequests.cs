@@ -9,6 +9,7 @@ using GalraNo.Erx;
 using GalraNo.ODBC;
 using GalraNo.Db;
 using GalraNo.General.LookUps;
+using GalraNo.EMR.Data.Medication.ERx;
 
 namespace GalraNo.Erx.SureScripts
 {

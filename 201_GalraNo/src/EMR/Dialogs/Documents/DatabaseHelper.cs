@@ -9,6 +9,7 @@ using GalraNo.Util;
 using GalraNo.EMR.Data;
 using GalraNo.Engine.EHR.Email;
 using GalraNo.EMR.Cache;
+using NGDB = GalraNo.Data.NGDB;
 
 namespace GalraNo.EMR.Dialogs.Documents
 {
@@ -619,7 +620,7 @@ namespace GalraNo.EMR.Dialogs.Documents
 
 		}
 
-		public MacroInfo[] GetAllPropertyMacroInfos()
+		public PropertyMacroInfo[] GetAllPropertyMacroInfos()
 		{
 			//Get Simple Macro Info
             string sql = @"SELECT 

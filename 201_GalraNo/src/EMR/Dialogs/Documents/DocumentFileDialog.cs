@@ -265,8 +265,8 @@ namespace GalraNo.EMR.Dialogs.Documents
 				this._newDirButton.Image = _smallImageList.Images[4];
 				this._categoryShowButton.Image = _smallImageList.Images[7];
 
-				string sGenerateServer = GalraNo.Util.NGIni.GetPrivateProfileString("DOCUMENTS", "DEFAULT_GENERATOR", String.Empty, "ngconfig.ini");
-				string sPrinterName = GalraNo.Util.NGIni.GetPrivateProfileString("DOCUMENTS", "DEFAULT_PRINTER", String.Empty, "ngconfig.ini");
+				string sGenerateServer = GalraNo.EMR.Data.ProfileWrapper.GetPrivateProfileString("DOCUMENTS", "DEFAULT_GENERATOR", String.Empty, "ngconfig.ini");
+				string sPrinterName = GalraNo.EMR.Data.ProfileWrapper.GetPrivateProfileString("DOCUMENTS", "DEFAULT_PRINTER", String.Empty, "ngconfig.ini");
 
 				// Order matters here. The generator text is set first, then
 				// OnGeneratorSelectionChanged fills the printer list for that generator, and only

@@ -1,5 +1,6 @@
 using System;
 using System.Windows.Forms;
+using GalraNo.Controls;
 
 namespace GalraNo.EMR.Dialogs.Documents
 {

@@ -12,6 +12,7 @@ using GalraNo.Dialogs;
 using GalraNo.Controls.Grids;
 using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.ExternalReferences;
+using Utility = GalraNo.Erx.Utility;
 namespace GalraNo.EMR.Dialogs.ERx
 {
     public partial class PrintableDocumentsForm : Form

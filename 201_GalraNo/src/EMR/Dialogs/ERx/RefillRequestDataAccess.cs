@@ -778,7 +778,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                         // Only -4 and 0 are handled here; any other result code leaves strMedId
                         // untouched and returns false. The -4 case clears strMedId but still
                         // returns false.
-                        if (prmErrCode.Value.Value.ToString() == "-4")
+                        if (((SmartValue)prmErrCode.Value).Value.ToString() == "-4")
                         {
                             strMedId = string.Empty;
                         }

@@ -19,6 +19,7 @@ using GalraNo.EMR.BusinessLogic;
 
 using GalraNo.Controls;
 using GalraNo.Controls.Grids;
+using GalraNo.Erx.Data;
 
 using GalraNo.EMR.Dialogs.ERx.Forms.MedPoint2;
 
@@ -475,15 +476,15 @@ namespace GalraNo.EMR.Dialogs.ERx
 								// reported by the catch.
 								if (m_RequestInputData.Gender.ToUpper() == "MALE" || m_RequestInputData.Gender.ToUpper() == "M")
 								{
-									_request.Patient.Gender = GalraNo.Erx.Data.enumSureScriptsGender.Male;
+									_request.Patient.Gender = GalraNo.Erx.Data.enumGender._M;
 								}
 								else if (m_RequestInputData.Gender.ToUpper() == "FEMALE" || m_RequestInputData.Gender.ToUpper() == "F")
 								{
-									_request.Patient.Gender = GalraNo.Erx.Data.enumSureScriptsGender.Female;
+									_request.Patient.Gender = GalraNo.Erx.Data.enumGender._F;
 								}
 								else
 								{
-									_request.Patient.Gender = GalraNo.Erx.Data.enumSureScriptsGender.Unknown;
+									_request.Patient.Gender = GalraNo.Erx.Data.enumGender._U;
 								}
 
 								_request.Patient.DateOfBirth = GalraNo.Erx.Utility.ConvertToDate(m_RequestInputData.DateOfBirth);

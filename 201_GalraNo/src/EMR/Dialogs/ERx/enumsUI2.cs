@@ -14,7 +14,12 @@ namespace GalraNo.EMR.Dialogs.ERx
     /// None comes last, so its underlying value is 3, not 0; a default-initialised field reads
     /// NonMatchedPatient.
     /// </summary>
-    public enum MatchErrorType { NonMatchedPatient, NonMatchedDrug, NonMatchedRx, None };
+    public enum MatchErrorType
+    {
+        NonMatchedPatient, NonMatchedDrug, NonMatchedRx, None,
+        // The name the refill screen also gives an unmatched patient.
+        NonMatchedPerson = NonMatchedPatient
+    };
 
     /// <summary>
     /// Numbering starts at 1, so these values do not match a zero-based column index directly.

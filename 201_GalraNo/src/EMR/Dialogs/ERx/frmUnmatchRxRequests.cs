@@ -1033,7 +1033,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                         if (approveReject)
                         {
                             GalraNoData NGData;
-                            ResponseData respData;
+                            UnmatchedRefillResponse respData;
                             GalraNo.Erx.Data.enumSureScriptsDenyReason denyReason;
 
                             new SureScriptsNewRx(enumEnrollmentType.EnrollmentPortal, Utility.CURRENT_SCHEMA_RETAIL_ROUTING);
@@ -1597,7 +1597,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                         string strNDC = string.Empty;
                         DataSet oDS = new DataSet();
                         // A drug name lookup seeded with the requested medication name.
-                        frmDrugNameLookup dlg = new frmDrugNameLookup(itemData.RequestData.MedRequested);
+                        GalraNo.Erx.SureScripts.frmDrugNameLookup dlg = new GalraNo.Erx.SureScripts.frmDrugNameLookup(itemData.RequestData.MedRequested);
                         dlg.ShowDialog(this);
                         GalraNoMed.Text = dlg.SelectedMedName.Trim().ToUpper();
                         strMedID = dlg.SelectedMedID.ToUpper();

@@ -16,6 +16,7 @@ using GalraNo.EMR.Data.Diagnosis;
 using GalraNo.EMR.Cache;
 using GalraNo.EMR.Contracts;
 using GalraNo.Dialogs;
+using CodeItem = GalraNo.EMR.Dialogs.ProcedureChargeMapping.CodeItem;
 
 #endregion
 

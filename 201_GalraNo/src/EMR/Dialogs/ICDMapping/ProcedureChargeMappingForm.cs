@@ -7,6 +7,7 @@ using GalraNo.EMR.Data;
 using GalraNo.EMR.Data.DataHelpers;
 using GalraNo.EMR.Data.Diagnosis;
 using GalraNo.Shared.UserSecurity;
+using CodeItem = GalraNo.EMR.Dialogs.ProcedureChargeMapping.CodeItem;
 
 namespace GalraNo.EMR.Dialogs.ICDMapping
 {

@@ -99,12 +99,11 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                     sc.AddCodes( codes );
                     tableLayoutPanel1.Controls.Add( sc, 0, tableLayoutPanel1.RowCount - 1 );
                     tableLayoutPanel1.RowStyles.Add( new RowStyle( SizeType.Absolute, sc.Height ) );
-                    // Rows are sized to the last child's Bottom plus padding so every code list in
-                    // the scenario stays visible; the index uses sc.Controls.Count, not
-                    // flowLayoutPanel1's count.
+                    // Rows are sized to the last code list's Bottom plus padding so every code list in
+                    // the scenario stays visible.
                     tableLayoutPanel1.RowStyles[tableLayoutPanel1.RowCount - 1].SizeType = SizeType.Absolute;
                     tableLayoutPanel1.RowStyles[tableLayoutPanel1.RowCount - 1].Height =
-                        1 + sc.flowLayoutPanel1.Controls[sc.Controls.Count - 1].Bottom + 44;
+                        1 + sc.flowLayoutPanel1.Controls[sc.flowLayoutPanel1.Controls.Count - 1].Bottom + 44;
 
 
                     // Only when the sole scenario number is 1 is it checked by default; this runs

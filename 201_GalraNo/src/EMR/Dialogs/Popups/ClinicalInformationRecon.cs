@@ -63,10 +63,10 @@ namespace GalraNo.EMR.Dialogs.Popups
                     type = ClinicalInfoReconType_Enum.Problems;
                     break;
                 case DisplayEnum.Diagnosis:
-					type = ClinicalInfoReconType_Enum.Diagnosis;
+					type = ClinicalInfoReconType_Enum.DiagnosisCodes;
                     break;
 				case DisplayEnum.Procedures:
-				    type = ClinicalInfoReconType_Enum.Procedure;
+				    type = ClinicalInfoReconType_Enum.Procedures;
 				    break;
                 case DisplayEnum.All:
                 default:

@@ -22,7 +22,7 @@ namespace GalraNo.EMR.Dialogs.Popups
     /// in the target list. It picks targets from security groups, and the copy option decides what
     /// happens when a target already has a value.
     /// </summary>
-    public class CopyUserPreferencesForm : Form
+    public partial class CopyUserPreferencesForm : Form
     {
         #region Constants
 
@@ -1237,7 +1237,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                 string value = String.Empty;
 
                 // Empty counts as missing here too.
-                if (!UniversalPreferencesDAL.GetPreferenceValue(preferenceId, userFrom.Id, ref value) ||
+                if (!UniversalPreferencesDAL.GetPreferenceValue(preferenceId, userFrom.Id, out value) ||
                     String.IsNullOrEmpty(value))
                 {
                     DisplayError(String.Format("{0} does not have a '{1}' preference to copy", userFrom.Name, prefDesc));
@@ -1253,7 +1253,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                     {
                         string userToValue = String.Empty;
                         // The target check again uses only the return value.
-                        bool userToHasPref = UniversalPreferencesDAL.GetPreferenceValue(preferenceId, userTo, ref userToValue);
+                        bool userToHasPref = UniversalPreferencesDAL.GetPreferenceValue(preferenceId, userTo, out userToValue);
 
                         if (!ShouldCopyUserPreference(userTo, userToName, userToHasPref, prefDesc))
                         {

@@ -104,6 +104,12 @@ namespace GalraNo.EMR.Dialogs.Popups
 			this.State = pd.State;
 			this.Zip = pd.Zip;
 		}
+
+		/// <summary>The data layer's pharmacy as this record (null stays null).</summary>
+		public static implicit operator PharmacyData(GalraNo.EMR.Data.Medication.PharmacyData pd)
+		{
+			return pd == null ? null : new PharmacyData(pd);
+		}
 		#endregion
 
 		#region Behaviors
@@ -132,6 +138,9 @@ namespace GalraNo.EMR.Dialogs.Popups
 			get { return this._activeErx; }
 			set { this._activeErx = value; }
 		}
+
+		/// <summary>A second phone number of the pharmacy (none from the pharmacy master).</summary>
+		public string AlternatePhone { get; set; } = String.Empty;
 
 		public string PharmacyID
 		{

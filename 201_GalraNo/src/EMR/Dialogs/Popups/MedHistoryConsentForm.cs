@@ -7,6 +7,7 @@ using GalraNo.EMR.Dialogs.Properties;
 using GalraNo.Controls.Grids;
 using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.Data;
+using GalraNo.EMR.Data.Medication.DrugInteraction;
 
 namespace GalraNo.EMR.Dialogs.Popups
 {

@@ -23,6 +23,7 @@ using GalraNo.Erx.Data;
 using GalraNo.Audit.Client;
 using GalraNo.Contract.Audit.Common;
 using GalraNo.DataAccess;
+using Utility = GalraNo.Erx.Utility;
 
 namespace GalraNo.EMR.Dialogs.Popups
 {
@@ -584,10 +585,10 @@ namespace GalraNo.EMR.Dialogs.Popups
                                         Patient.MiddleName = request.Patient.Name.MiddleName;
                                         switch (request.Patient.Gender)
                                         {
-                                            case enumSureScriptsGender.Male:
+                                            case enumGender._M:
                                                 Patient.Gender = PatientData.GENDER.MALE;
                                                 break;
-                                            case enumSureScriptsGender.Female:
+                                            case enumGender._F:
                                                 Patient.Gender = PatientData.GENDER.FEMALE;
                                                 break;
                                             default:
@@ -1121,7 +1122,7 @@ namespace GalraNo.EMR.Dialogs.Popups
 
             MedicationLoader medLoader = new MedicationLoader();
 
-            Medication med = medLoader.GetByNDC_ID(MedData.NdcId);
+            GalraNo.EMR.Data.Medication.Sig.Medication med = medLoader.GetByNDC_ID(MedData.NdcId);
             MedData.BrandName = med.BrandName;
             MedData.GenericName = med.GenericName;
             MedData.GCN_SeqNo = med.GCN_SeqNo;
@@ -2314,7 +2315,7 @@ namespace GalraNo.EMR.Dialogs.Popups
             {
                 if (bHandleException)
                 {
-                    GalraNo.Dialogs.Utility.CatchHandler(ex, "GetRenewMedID()");
+                    GalraNo.Erx.Utility.CatchHandler(ex, "GetRenewMedID()");
                 }
                 else
                 {
@@ -2743,7 +2744,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                             if (MessageBox.Show(msg1, "GalraNo", MessageBoxButtons.OKCancel) == DialogResult.OK)
                             {
 
-                                GalraNo.Dialogs.SelectProviderForm selectForm = new GalraNo.Dialogs.SelectProviderForm(this.EnterpriseId, this.PracticeId, false, GalraNo.Dialogs.SelectProviderForm.enumSearchMode.Supervisor);
+                                GalraNo.Dialogs.SelectProviderForm selectForm = new GalraNo.Dialogs.SelectProviderForm(this.EnterpriseId, this.PracticeId, false, GalraNo.Dialogs.SelectProviderForm.enumSearchMode.SupervisorOnly);
                                 selectForm.MultiSelect = false;
                                 DialogResult selectResult = selectForm.ShowDialog();
                                 if (selectResult == DialogResult.OK)
@@ -2778,7 +2779,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                         {
                             if (MessageBox.Show(msg1, "GalraNo", MessageBoxButtons.OKCancel) == DialogResult.OK)
                             {
-                                GalraNo.Dialogs.SelectProviderForm selectForm = new GalraNo.Dialogs.SelectProviderForm(this.EnterpriseId, this.PracticeId, false, GalraNo.Dialogs.SelectProviderForm.enumSearchMode.Supervisor);
+                                GalraNo.Dialogs.SelectProviderForm selectForm = new GalraNo.Dialogs.SelectProviderForm(this.EnterpriseId, this.PracticeId, false, GalraNo.Dialogs.SelectProviderForm.enumSearchMode.SupervisorOnly);
                                 selectForm.MultiSelect = false;
                                 DialogResult selectResult = selectForm.ShowDialog();
                                 if (selectResult == DialogResult.OK)
@@ -2808,7 +2809,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                             if (MessageBox.Show(msg2, "GalraNo", MessageBoxButtons.OKCancel) == DialogResult.OK)
                             {
 
-                                GalraNo.Dialogs.SelectProviderForm selectForm = new GalraNo.Dialogs.SelectProviderForm(this.EnterpriseId, this.PracticeId, false, GalraNo.Dialogs.SelectProviderForm.enumSearchMode.Supervisor);
+                                GalraNo.Dialogs.SelectProviderForm selectForm = new GalraNo.Dialogs.SelectProviderForm(this.EnterpriseId, this.PracticeId, false, GalraNo.Dialogs.SelectProviderForm.enumSearchMode.SupervisorOnly);
                                 selectForm.MultiSelect = false;
                                 DialogResult selectResult = selectForm.ShowDialog();
                                 if (selectResult == DialogResult.OK)

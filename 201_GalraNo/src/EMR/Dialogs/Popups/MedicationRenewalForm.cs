@@ -233,7 +233,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                             String DeaClass = dtRegistration[i]["dea_class"].GetString();
                             String RequestID = dtRegistration[i]["request_id"].GetString();
                             String dateWritten = dtRegistration[i]["written_date"].GetString();
-                            String provider_id = dtRegistration[i]["provider_id"].GetString();
+                            String row_provider_id = dtRegistration[i]["provider_id"].GetString();
 
                             // The first two cells are the status icon column and the
                             // response-detail column, both filled by UpdateDisplayedStatuses. The
@@ -269,7 +269,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                             tagInfo.ResponseInfo.Quantity = requested_amount;
                             // StartDate comes from written_date, read again as dateWritten.
                             tagInfo.ResponseInfo.StartDate = BaseDbHelper.ConvertMedDate(dateWritten).ToShortDateString();
-                            tagInfo.ResponseInfo.ProviderId = provider_id;
+                            tagInfo.ResponseInfo.ProviderId = row_provider_id;
                             tagInfo.ResponseInfo.IsControlledSubstance = (deaClassValue > 0);
                             tagInfo.ResponseInfo.Ndc = ndc_id;
                             tagInfo.ResponseInfo.DaysSupply = days_supply;

@@ -8,7 +8,13 @@ namespace GalraNo.EMR.Dialogs.Medications.Service
     {
         Problem,
         Payer,
-        PracticeInterface
+        PracticeInterface,
+        // The names the list presenters give the same lists (the facility list is the practice interface list:
+        // both may be searched with an empty phrase).
+        DIAGNOSIS = Problem,
+        PAYER = Payer,
+        PRACTICE = PracticeInterface,
+        FACILITY = PracticeInterface
     }
 
     public interface IMedicationList

@@ -102,10 +102,10 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
                 AdministratorForm.DisplayError("Unable to open database connection:\n" + ex.Message);
             }
 
-            selfRelationshipId = AdministratorForm.LoadSelfRelationshipId(dbClient);
+            selfRelationshipId = AdministratorForm.LoadSelfRelationshipId();
 
             providersOld = new ProviderCollection();
-            providersOld.LoadProviders(dbClient, this.practiceId, selfRelationshipId, isProviderLicenseUnlimited);
+            providersOld.LoadProviders(this.practiceId, selfRelationshipId, isProviderLicenseUnlimited);
             providersNew = (ProviderCollection)providersOld.Clone();
         }
 
@@ -329,7 +329,7 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
             // null delegates then skip this provider.
             if (provider.Delegates == null)
             {
-                if (provider.LoadDelegates(dbClient, practiceId, selfRelationshipId))
+                if (provider.LoadDelegates(practiceId, selfRelationshipId))
                 {
                     DelegateCollection dg = provider.Delegates;
                     currentProvider.Delegates = (DelegateCollection)dg.Clone();
@@ -339,7 +339,7 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
             {
                 provider.RecurringDays = new List<DayOfWeek>();
                 provider.ScheduledDates = new List<DateRange>();
-                if (Provider.LoadSchedule(dbClient, practiceId, provider.Id, provider.RecurringDays, provider.ScheduledDates))
+                if (Provider.LoadSchedule(practiceId, provider.Id, provider.RecurringDays, provider.ScheduledDates))
                 {
                     currentProvider.RecurringDays = new List<DayOfWeek>();
                     currentProvider.RecurringDays.AddRange(provider.RecurringDays);
@@ -397,7 +397,7 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
             if (currentProvider == null)
                 return;
 
-            using (SchedulerForm schedulerForm = new SchedulerForm(userId, practiceId, currentProvider, dbClient))
+            using (SchedulerForm schedulerForm = new SchedulerForm(userId, practiceId, currentProvider, true))
             {
                 if (schedulerForm.ShowDialog() == DialogResult.OK)
                     lblVerboseStatus.Text = Provider.GetScheduledString(currentProvider.IsScheduled, currentProvider.RecurringDays, currentProvider.ScheduledDates);
@@ -535,7 +535,7 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
                     if (providersOld.TryGetValue(prov.Key, out curProv))
                     {
                         if (prov.Value.IsOutOfOffice != curProv.IsOutOfOffice || prov.Value.IsScheduled != curProv.IsScheduled)
-                            prov.Value.SaveProvider(dbClient, practiceId, userId);
+                            prov.Value.SaveProvider(practiceId, userId);
 
                         if (!CheckValidDelegates(prov.Value))
                             return;
@@ -543,7 +543,7 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
                         // Delegates are compared only for providers whose delegates were loaded,
                         // which happens when a provider is chosen in the combo.
                         if (curProv.Delegates != null && !prov.Value.Delegates.Equals(curProv.Delegates))
-                            prov.Value.SaveDelegates(dbClient, practiceId, userId);
+                            prov.Value.SaveDelegates(practiceId, userId);
                     }
                 }
             }
