@@ -48,6 +48,38 @@ namespace TiffCodecs
 		}
 
 		/// <summary>
+		/// Packs count samples of one byte each to 4 bits into target at targetOffset, the first
+		/// sample in the low nibble when packedIn0, else in the high nibble; targetSize bytes from
+		/// targetOffset are cleared first.
+		/// </summary>
+		public static void a(byte[] source, int sourceOffset, byte[] target, int targetOffset, int targetSize, int count, bool packedIn0)
+		{
+			Array.Clear(target, targetOffset, System.Math.Min(targetSize, target.Length - targetOffset));
+			for (int i = 0; i < count; i++)
+			{
+				int value = source[sourceOffset + i] & 0x0F;
+				bool high = ((i & 1) == 0) != packedIn0;
+				target[targetOffset + (i >> 1)] |= (byte)(high ? (value << 4) : value);
+			}
+		}
+
+		/// <summary>
+		/// Packs count samples of one byte each (0 or not) to one bit each, first sample in the
+		/// high bit; targetSize bytes of the target are cleared first.
+		/// </summary>
+		public static void PackBits(byte[] source, int sourceOffset, byte[] target, int targetSize, int count)
+		{
+			Array.Clear(target, 0, targetSize);
+			for (int i = 0; i < count && sourceOffset + i < source.Length; i++)
+			{
+				if (source[sourceOffset + i] != 0)
+				{
+					target[i >> 3] |= (byte)(0x80 >> (i & 7));
+				}
+			}
+		}
+
+		/// <summary>
 		/// Swaps the first and third byte of count 3-byte pixels, turning RGB into BGR and back.
 		/// </summary>
 		public static void b(byte[] pixels, int offset, int count)

@@ -128,7 +128,7 @@ namespace TiffCodecs
 
 		private void ReadTables(EndianStream stream, TiffCodec.TiffHeader header, JpegFormat.y reader)
 		{
-			ImGearMetadataLeaf leaf = TiffCodec.LookUpTagLeaf(((Codecs.FormatInfoBase)this.uj).a(), ImGearTIFTagIDs.JPEG_TABLES);
+			ImGearMetadataLeaf leaf = TiffCodec.LookUpTagLeaf(((Codecs.FormatInfoBase)this.uj).Metadata, ImGearTIFTagIDs.JPEG_TABLES);
 			if (leaf != null && leaf.Data is Array)
 			{
 				byte[] array = leaf.Data as byte[];
@@ -215,7 +215,7 @@ namespace TiffCodecs
 				byte[] array = (byte[])raster.Content;
 				ImGearArrayRef raster2 = this.ui.GetRaster(startRow);
 				byte[] array2 = (byte[])raster2.Content;
-				int num2 = this.ui.ct() * num;
+				int num2 = this.ui.GetRowStride() * num;
 				System.Array.Copy(array, 0, array2, raster2.Offset, num2);
 			}
 			else
@@ -290,7 +290,7 @@ namespace TiffCodecs
 			byte[] array3 = (byte[])raster.Content;
 			ImGearArrayRef raster2 = this.ul.GetRaster(startRow);
 			byte[] array4 = (byte[])raster2.Content;
-			int num2 = this.ul.ct() * num;
+			int num2 = this.ul.GetRowStride() * num;
 			System.Array.Copy(array3, 0, array4, raster2.Offset, num2);
 			return startRow + num;
 		}
@@ -349,7 +349,7 @@ namespace TiffCodecs
 				byte[] array = (byte[])raster.Content;
 				ImGearArrayRef raster2 = this.uo.GetRaster(startRow);
 				byte[] array2 = (byte[])raster2.Content;
-				int num2 = this.uo.ct() * num;
+				int num2 = this.uo.GetRowStride() * num;
 				System.Array.Copy(array, 0, array2, raster2.Offset, num2);
 			}
 			else
@@ -507,7 +507,7 @@ namespace TiffCodecs
 		private void EncodeBuffer(EndianStream stream)
 		{
 			ImGearRasterPage imGearRasterPage = new ImGearRasterPage();
-			((ImGearPage)imGearRasterPage).a(this.ut);
+			((ImGearPage)imGearRasterPage).InternalDIB = this.ut;
 			using (ConversionResult convInfo = JpegFormat.a(imGearRasterPage, this.uu, true, (ImGearSaveOptions)null))
 			{
 				this.WriteJpegStrip(imGearRasterPage, stream, convInfo);
@@ -531,7 +531,7 @@ namespace TiffCodecs
 				if (num < this.ur.Height)
 				{
 					imGearArrayRef = this.ut.GetRaster(i);
-					raster = this.us.ConvInfo.a(this.ur, startRow + i, this.us.ConvInfo);
+					raster = this.us.ConvInfo.RowFetcher(this.ur, startRow + i, this.us.ConvInfo);
 					num2 = raster.Offset + xStart * this.us.SamplesPerPixel;
 					System.Array.Copy(raster.Content, num2, imGearArrayRef.Content, imGearArrayRef.Offset, xCount * this.us.SamplesPerPixel);
 				}

@@ -32,11 +32,11 @@ internal partial class DeflateStripEncoder : TiffCodec.TileCodec {
   // re-read the same rows.
   if (xStart + xCount >= targetDib.Width) {
    if (stripHeader.Tiled) {
-    // In tiled mode the base row jumps after the last row of a tile; in strip mode it steps each
-    // row except the block's last.
+    // In tiled mode the base row jumps past the last row of a tile; in strip mode it steps each
+    // row.
     if (tileRow == rowsPerBlock - 1)
-     currentRow = row;
-   } else if (tileRow != rowsPerBlock - 1)
+     currentRow = row + 1;
+   } else
     ++currentRow;
   }
  }
@@ -104,6 +104,18 @@ internal partial class DeflateStripEncoder : TiffCodec.TileCodec {
   WriteStrip(stream, 0, ref headerPosition);
   // Returns the image row reached so far, which the caller uses to place the next tile or strip.
   return currentRow;
+ }
+
+ public DeflateStripEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, RowEncoder encoder, ConversionResult convInfo) {
+  targetDib = dib;
+  stripHeader = header;
+  planar = header.PlanarConfig == TiffCodec.TiffPlanarConfigurations.PLANAR;
+  rowsPerBlock = header.Tiled ? header.TileHeight : header.RowsPerStrip;
+  int width = header.Tiled ? header.TileWidth : dib.Width;
+  rowBytes = (width * (planar ? 1 : header.SamplesPerPixel) * header.BitsPerSample[0] + 7) / 8;
+  rowBuffer = new byte[rowBytes];
+  chunkSize = rowBytes * rowsPerBlock;
+  fillRow = FillRow;
  }
 
  public override void Reset() {

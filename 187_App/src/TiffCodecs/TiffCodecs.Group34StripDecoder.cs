@@ -62,7 +62,7 @@ internal class Group34StripDecoder : TiffCodec.StripCodec {
   eolRequired = false;
   // Any fill order other than FillOrder1 is treated as reversed bit order within each byte.
   bool reverseFillOrder = header.FillOrder != TiffCodec.TiffFillOrder.FillOrder1;
-  bool photoFlag = (header.PhotoInterp != ImGearPhotoInterpretations.PHOTO_INTERP_UNKNOWN ? 1 : 0) != 0;
+  bool photoFlag = (header.PhotoInterp != ImGearPhotoInterpretations.BLACKZERO ? 1 : 0) != 0;
   decoder = CreateDecoder(reverseFillOrder, photoFlag);
  }
 }

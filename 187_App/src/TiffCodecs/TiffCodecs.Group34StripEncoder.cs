@@ -18,18 +18,43 @@ internal class Group34StripEncoder : TiffCodec.TileCodec {
  private EndianStream output;
 
  private IFaxEncoder CreateGroup4Encoder(EndianStream stream, bool reverseFillOrder, bool keepPixels, int width) {
-  return new Group4Encoder(stream, reverseFillOrder, keepPixels, width);
+  return new Group4Encoder(stream, reverseFillOrder, !keepPixels, width);
  }
 
  private IFaxEncoder CreateGroup3TwoDEncoder(EndianStream stream, IGGroup31dTypes type, bool reverseFillOrder, bool keepPixels, int width, int stripCount) {
-  return new Group3TwoDEncoder(stream, type, reverseFillOrder, keepPixels, width, stripCount);
+  return new Group3TwoDEncoder(stream, type, reverseFillOrder, !keepPixels, width, stripCount);
  }
 
  private IFaxEncoder CreateGroup3OneDEncoder(EndianStream stream, bool reverseFillOrder, bool keepPixels, int width, IGGroup31dTypes type, bool eolFlag, bool classFFlag) {
-  return new Group3OneDEncoder(stream, reverseFillOrder, keepPixels, width, type, eolFlag, classFFlag);
+  return new Group3OneDEncoder(stream, reverseFillOrder, !keepPixels, width, type, eolFlag, classFFlag);
  }
 
  public override void Reset() { }
+
+ // Codes the rows of one strip (or the columns xStart to xStart + xCount of one tile row) from
+ // the page's run rows; rows below the image are coded blank. The strip ends with the coding's
+ // end codes (the G3 end-of-page sequence for class F only).
+ public override int SaveTile(EndianStream stream, int startRow, int xStart, int xCount, int plane) {
+  int width = tiled ? tileWidth : targetDib.Width;
+  int row = startRow;
+  encoder.StartEncoding();
+  for (int i = 0; i < rowsPerBlock; i++, row++) {
+   int[] runs = PixelStorage.CreateBlankRow(width);
+   if (row < targetDib.Height) {
+    ImGearArrayRef raster = stripHeader.ConvInfo.RowFetcher(targetDib, row, stripHeader.ConvInfo);
+    int[] source = (int[]) raster.Content;
+    if (tiled || xStart != 0) {
+     runs = PixelStorage.b(width);
+     PixelStorage.CopyRange(source, xStart, width, runs);
+    } else
+     runs = PixelStorage.CloneRow(source);
+   }
+   encoder.EncodeAndWriteRow(stream, runs, width, i == rowsPerBlock - 1 || row == targetDib.Height - 1);
+  }
+  encoder.FinishEncoding();
+  encoder.FinishEncoding(stripHeader.SaveClassF);
+  return row;
+ }
 
  public Group34StripEncoder(ImGearDIB dib, TiffCodec.TiffHeader header, EndianStream stream) {
   stripHeader = header;

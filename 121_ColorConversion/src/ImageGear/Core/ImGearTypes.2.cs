@@ -407,7 +407,10 @@ namespace ImageGear.Core
 		/// <summary>
 		/// The resolution units are one tenth of a centimeter.
 		/// </summary>
-		TEN_CENTIMETERS
+		TEN_CENTIMETERS,
+		// Named by 187's TIFF reader (new values, only uniqueness matters).
+		FOOT,
+		MILLIMETER
 	};
 
 	/// <summary>
@@ -647,7 +650,9 @@ namespace ImageGear.Core
         INCOMPATIBLEARTFILE,
         ARTUnrecognizedMarkType,
         // Named by the annotation module (266): a secured operation that the access rights do not permit.
-        ERROR_ART_NO_ACCESS
+        ERROR_ART_NO_ACCESS,
+        // Named by 187 (common formats): a metadata node asked for is not there.
+        NOT_FOUND
 
     };
 
@@ -657,7 +662,11 @@ namespace ImageGear.Core
 	/// </summary>
 	public enum ImGearMaskChannelModes {
 		ColorIndicatesSelectedArea,
-		ColorIndicatesMaskedArea
+		ColorIndicatesMaskedArea,
+		// Named by 187's TIFF codec for unassociated and associated extra channels (new values,
+		// only uniqueness matters).
+		NOASSOC,
+		ASSOCIATED
 	};
 
 	/// <summary>

@@ -51,6 +51,22 @@ namespace ImageGear.Formats {
 		/// <summary>The two-dimensional coding algorithm with the EOL synchronization at the beginning of each line.</summary>
 		G32DP = 4,
 		/// <summary>I/OCA Group 3.</summary>
-		IOCAG3 = 5
+		IOCAG3 = 5,
+		// The coding types of 187's fax encoders (new values, only uniqueness matters):
+		/// <summary>1D rows, each ended by an EOL.</summary>
+		Group3_1D = 6,
+		/// <summary>2D rows, each begun by an EOL and the 1D/2D tag bit.</summary>
+		Group3_2D = 7,
+		/// <summary>TIFF flavour: a leading EOL, then rows each ended by an EOL.</summary>
+		TIFFGroup32D = 8,
+		/// <summary>1D rows with no EOL, each padded to a byte boundary.</summary>
+		Group41D = 9,
+		/// <summary>Rows ended by 32-bit codes.</summary>
+		Group2 = 10,
+		// The same types under the names the TIFF strip encoder gives them.
+		IG_GROUP3_1D = Group41D,
+		IG_GROUP3_1D_FILL = Group3_1D,
+		IG_GROUP3_2D = TIFFGroup32D,
+		IG_GROUP32D_MULTIPAGE = Group3_2D
 	};
 }

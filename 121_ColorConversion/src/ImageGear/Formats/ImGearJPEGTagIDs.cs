@@ -58,5 +58,10 @@ public enum ImGearJPEGTagIDs
 	APP15 = 65519,
 	COM = 65534,
 	ICCPROFILEDATA = 393,
-	XMP = 395
+	XMP = 395,
+	// Named by 187 (new values, only uniqueness matters): the header of the XMP packet and the
+	// Photoshop resource trees under APP13.
+	IGJPG_XAPMetadataHdr = 396,
+	APPLEVELS2K = 397,
+	PHOTOSHOP = 398
 }

@@ -102,5 +102,23 @@ namespace ImageGear.Formats
         ImGearSGI = (int)ImGearFormats.SGI,
         // Named by the annotation module (160): no metadata format yet.
         UNKNOWN = (int)ImGearFormats.UNKNOWN,
+        // Named by 187 (common formats): new values, only uniqueness matters.
+        VOID = 1045,
+        PS_IRB = 1046,
+        PHOTOSHOP_ICCPROFILE = 1047,
+        EXIF_BASIC_INFO = 1048,
+        EXIF_CAMERA_SETTINGS = 1049,
+        EXIF_EQUIPMENT = 1050,
+        EXIF_FOCUS_INFO = 1051,
+        EXIF_IMAGE_PROCESSING = 1052,
+        EXIF_RAW_DEV = 1053,
+        EXIF_RAW_DEV2 = 1054,
+        FormDataRecordMetadata = 1055,
+        IptcEnvelopeMetadata = 1056,
+        IptcNewNaaMetadata = 1057,
+        IptcNewsPhotoMetadata = 1058,
+        TIFFHeaderMetadata = 1059,
+        TextInformationMetadata = 1060,
+        TextRecordMetadata = 1061,
     }
 }

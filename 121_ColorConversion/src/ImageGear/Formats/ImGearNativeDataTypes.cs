@@ -22,5 +22,7 @@ namespace ImageGear.Formats
         RAW_DATA,
         INT64,
         UINT64,
+        // Named by 187's metadata serializer (new value).
+        TypeInt24,
     }
 }

@@ -13,5 +13,9 @@ public enum ImGearPNGTagIDs
 	/// <summary>
 	/// ProfileData, the embedded profile inside the iCCP chunk.
 	/// </summary>
-	ICCP_DATA = 0x7048597F
+	ICCP_DATA = 0x7048597F,
+	/// <summary>
+	/// The tRNS chunk.
+	/// </summary>
+	PNG_Tag_tRNS = 0x74524E53
 }

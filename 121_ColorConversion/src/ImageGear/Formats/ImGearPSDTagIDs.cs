@@ -5,7 +5,11 @@ namespace ImageGear.Formats;
 /// </summary>
 public enum ImGearPSDTagIDs
 {
-	PHOTOSHOP_RESOURCES = 2110
+	PHOTOSHOP_RESOURCES = 2110,
+	// Named by 187 (new values, only uniqueness matters).
+	IGPSD_BasicMetadata = 2111,
+	IGPSD_ResourceBlock = 2112,
+	IGPSD_XMPMetadata = 2113
 }
 
 /// <summary>
@@ -21,5 +25,22 @@ public enum ImGearPHOTOSHOPTagIDs
 	/// <summary>
 	/// Resource 1039, the ICC profile.
 	/// </summary>
-	ICCProfile = 1039
+	ICCProfile = 1039,
+	/// <summary>
+	/// Resource 1006, the alpha channel names.
+	/// </summary>
+	ALPHA_NAMES = 1006,
+	/// <summary>
+	/// Resource 1007, the display information.
+	/// </summary>
+	DISPLAY_INFO = 1007,
+	/// <summary>
+	/// Resource 1028, the IPTC-NAA record.
+	/// </summary>
+	IPTC_NAA = 1028,
+	// Named by 187 (new values, only uniqueness matters): a resource's bytes, the image
+	// resources block and the "Photoshop 3.0" signature.
+	BIMBYTEARRAY = 5,
+	IMAGEMETADATA = 6,
+	PHOTOSHOP3 = 7
 }

@@ -21,5 +21,23 @@ public enum ImGearXMPTagIDs
 	Lang,
 	Struct,
 	Qualifiers,
-	Qualifier
+	Qualifier,
+	// Named by 187's XMP codec, which builds its own trees with them (new values, only uniqueness
+	// matters).
+	IGXMP_Schema,
+	IGXMP_ChildList,
+	IGXMP_Group,
+	IGXMP_Prefix,
+	IGXMP_Properties,
+	IGXMP_PropName,
+	IGXMP_PropValue,
+	IGXMP_PropSimpleValue,
+	IGXMP_PropOneValStruct,
+	IGXMP_PropArrayBag,
+	IGXMP_PropArraySeq,
+	IGXMP_PropArrayAlt,
+	IGXMP_ArrayItem,
+	IGXMP_Qualifier,
+	IGXMP_Field,
+	IGXMP_Lang
 }

@@ -521,7 +521,7 @@ namespace App.Core
             else if (Metadata.Child.Format == ImGearMetadataFormats.ImGearEXIF_FPXR)
             {
                 Enum[] DDat = new Enum[] { (ImGearTIFTagIDs)ImGearMetadataFormats.TIF };
-                mt = (Metadata.a(DDat) as ImGearMetadataTree);
+                mt = (Metadata.FindNode(DDat) as ImGearMetadataTree);
             }
             return mt;
         }

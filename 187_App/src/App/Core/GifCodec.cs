@@ -278,7 +278,7 @@ namespace App.Core
             bool iter = (THeader.dispDesc.Packed & 0x40) == 0x40;
 			int rasterWidth		= RowBytes(pGearDIB.Width,1);
 			byte[]	rasterBits	= new byte[ rasterWidth ];
-			int[] shifted	= PixelStorage.CreateIntRow(pGearDIB.Width);
+			int[] shifted	= PixelStorage.CreateRowBuffer(pGearDIB.Width);
 			
 			// pitch starts at -8 so that the first += step lands on row 0.
 			int pass = 0;  int pitch = -8; int step = 8; 
@@ -307,9 +307,9 @@ namespace App.Core
 				if (pGearDIB.BitDepth == 1) 
 				{
                     RunLengthDib bitDIB = (RunLengthDib) page.DIB;
-                    PixelStorage.PackBits(tempImage, offset, rasterBits, rasterWidth, pGearDIB.Width);
+                    TiffCodecs.PixelConverter.PackBits(tempImage, offset, rasterBits, rasterWidth, pGearDIB.Width);
                     PixelStorage.a(rasterBits, 0, shifted, pGearDIB.Width);
-					bitDIB.Rasters[pitch] = PixelStorage.ToRaster(shifted);
+					bitDIB.RowRuns[pitch] = PixelStorage.PackRow(shifted);
 				} 
 				else 
 				{					

@@ -56,7 +56,7 @@ namespace App.Core
             {
                 int bytesCount = (length + 31 & ~31) >> 3;
                 byte[] row = new byte[bytesCount];
-                TiffCodecs.ArrayHelper.a(row, 0xff);
+                App.Metadata.ArrayResizer.a(row, 0, row.Length, (byte)0xff);
                 RunEndsRaster = App.Metadata.PixelStorage.b(length);
                 App.Metadata.PixelStorage.a(row, 0, RunEndsRaster, length);
             }

@@ -927,7 +927,7 @@ namespace App.Core
 						outputBytes  =
 							(byte[]) ArrayResizer.Resize(outputBytes, outputBytes.Length + 4);
 						
-						tempBytes = ArrayResizer.ConvertNumberArrayToByte(
+						tempBytes = ArrayConversions.GetBytes(
 							4, intSize, 0, IGByteOrder.BIG_ENDIAN);
 
 						outputBytes[outputBytes.Length - 4] =

@@ -7,9 +7,9 @@ namespace App.Core
 {
 	internal partial class JpegFormat
 	{
-		public class JfifThumbnailFormat : FormatBase
+		public partial class JfifThumbnailFormat : FormatBase
 		{
-			public class ThumbnailDecoder : BasicFormatInfo
+			public partial class ThumbnailDecoder : BasicFormatInfo
 			{
 				public void Read(EndianStream stream)
 				{
@@ -31,7 +31,7 @@ namespace App.Core
 
 				public global::ImageGear.Core.ImGearRasterPage CreateThumbnailPage(JpegFormat2.JpegHeaderData header)
 				{
-					ImGearFileFormats.Filters.Get(ImGearFormats.Jpeg);
+					ImGearFileFormats.Filters.Get(ImGearFormats.JPG);
 					var jpegheader = header.JPEGHeader;
 					// The page is always 8 bits per channel across three RGB channels, sized from
 					// the JFIF thumbnail width and height in the header.
@@ -49,7 +49,7 @@ namespace App.Core
 					// Rewinds to the start so the JPEG decoder reads the thumbnail from its first
 					// byte, whatever the stream position before.
 					stream.Seek(0L, global::ImageGear.Core.IGSeekOrigin.BEGIN);
-					ImGearFileFormats.Filters.Get(ImGearFormats.Jpeg);
+					ImGearFileFormats.Filters.Get(ImGearFormats.JPG);
 					var jpegheader = this.JPEGHeader;
 					JpegFormat.a((ArrayDIB)page.DIB, stream, jpegheader);
 				}

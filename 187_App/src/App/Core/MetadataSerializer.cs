@@ -407,7 +407,7 @@ namespace App.Core
 					break;
 				case ImGearNativeDataTypes.INT32:
 					leftover=databuffer.Length%4==0?0:1;
-					data=ArrayResizer.ConvertToIntArray(databuffer.Length/4+leftover, databuffer, 0, IGByteOrder.BIG_ENDIAN);
+					data=ArrayConversions.ToInt32Array(databuffer.Length/4+leftover, databuffer, 0, IGByteOrder.BIG_ENDIAN);
 					break;
 				case ImGearNativeDataTypes.STRING:
 					// Char tags are decoded as strings, while unknown and byte types keep the raw
@@ -637,7 +637,7 @@ namespace App.Core
 				case ImGearNativeDataTypes.INT32:
 				case ImGearNativeDataTypes.TypeInt24:
 					int[] num2=(int[])values;
-					buf = ArrayResizer.ConvertFromIntArray(num2.Length*4, num2, 0, ss) ;
+					buf = ArrayConversions.GetBytes(num2.Length*4, num2, 0, ss) ;
 					break;
 				case ImGearNativeDataTypes.STRING:
 					buf=TextCodec.GetDefaultBytes((string)values);
@@ -661,7 +661,7 @@ namespace App.Core
 				// rec.Data is reset to empty before each record in BuildBuffer, so here it becomes
 				// exactly the 4 length bytes.
 				rec.Data=(byte[])ArrayResizer.Resize(rec.Data, 4);
-				byte[] buffer=ArrayResizer.ConvertFromIntArray(4,length, 0, ss) ;
+				byte[] buffer=ArrayConversions.GetBytes(4,length, 0, ss) ;
 				buffer.CopyTo(rec.Data, 0);
 			}
 
@@ -714,7 +714,7 @@ namespace App.Core
 											   };
 					tagitem=tagarray1;
 					
-					ret = head.GetNode(tagitem) as ImGearMetadataTree ;
+					ret = head.FindNode(tagitem) as ImGearMetadataTree ;
 					break;
 
 				case ImGearMetadataFormats.JPG:
@@ -727,7 +727,7 @@ namespace App.Core
 
 					// The JPEG path is APP13, then the Photoshop resource block, then image
 					// metadata. The IPTC tree is a child of that node, with the same tag.
-					ImGearMetadataTree rettemp=(ImGearMetadataTree)head.GetNode(tagitem);
+					ImGearMetadataTree rettemp=(ImGearMetadataTree)head.FindNode(tagitem);
 				
 					if(rettemp!=null)
 						ret = rettemp.Children.GetTree(ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);
@@ -800,12 +800,12 @@ namespace App.Core
 						{
 							if(photoShopRes==null)
 							{
-								retmeta=recMeta.AddChild(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPG, ImGearJPEGTagIDs.APP13)});
+								retmeta=recMeta.EnsurePath(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPG, ImGearJPEGTagIDs.APP13)});
 								// A new APP13 segment gets the Photoshop 3.0 signature leaf,
 								// null-terminated, before its resource subtree is added.
 								retmeta.Children.Remove((int)ImGearPHOTOSHOPTagIDs.PHOTOSHOP3);
 								retmeta.Children.AddOrdered(new ImGearMetadataLeaf(ImGearMetadataFormats.JPG, (int)ImGearPHOTOSHOPTagIDs.PHOTOSHOP3, "Photoshop 3.0" + (char)0, ImGearNativeDataTypes.STRING, false));
-								photoShopRes = retmeta.AddChild(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPG, ImGearJPEGTagIDs.APPLEVELS2K)});
+								photoShopRes = retmeta.EnsurePath(new IGMetadataTreeDesc[]{new IGMetadataTreeDesc(ImGearMetadataFormats.JPG, ImGearJPEGTagIDs.APPLEVELS2K)});
 							}
 
 							ImGearMetadataTree photoshopMetaData = new ImGearMetadataTree(ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,(int)ImGearPHOTOSHOPTagIDs.IMAGEMETADATA);

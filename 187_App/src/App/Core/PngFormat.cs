@@ -425,9 +425,9 @@ namespace App.Core
 				if (container.a.PNG_hdr.color_type == IGPNGColorFormat.PNG_CT_PALETTE)
 				{
 					int num4 = FindTransparentIndex(header.Metadata);
-					if (header.Metadata != null && num4 >= 0 && num4 < header.Metadata.Length)
+					if (header.Palette != null && num4 >= 0 && num4 < header.Palette.Length)
 					{
-						result.Transparency = new ImageGear.Core.ImGearTransparency(header.Metadata[num4].Red, header.Metadata[num4].Green, header.Metadata[num4].Blue);
+						result.Transparency = new ImageGear.Core.ImGearTransparency(header.Palette[num4].Red, header.Palette[num4].Green, header.Palette[num4].Blue);
 					}
 				}
 				else if (container.a.PNG_hdr.color_type == IGPNGColorFormat.PNG_CT_GRAY)
@@ -2485,11 +2485,11 @@ namespace App.Core
 				{
 					int[] array = (int[])inData.Content;
 					int num2 = (header.width + 7) / 8;
-					PixelStorage.a(array, out_buff, out_offset, num2);
+					PixelStorage.a(array, out_buff, out_offset, header.width);
 					break;
 				}
 				case 4:
-					PixelStorage.a((byte[])inData.Content, inData.Offset, out_buff, out_offset, PixValCount, header.width, allocatePixels: false);
+					PixelConverter.a((byte[])inData.Content, inData.Offset, out_buff, out_offset, PixValCount, header.width, packedIn0: false);
 					break;
 				case 8:
 					System.Array.Copy((byte[])inData.Content, inData.Offset + num, out_buff, out_offset, header.width);
@@ -2517,11 +2517,11 @@ namespace App.Core
 				{
 					int[] array2 = (int[])inData.Content;
 					int num2 = (header.width + 7) / 8;
-					PixelStorage.a(array2, out_buff, out_offset, num2);
+					PixelStorage.a(array2, out_buff, out_offset, header.width);
 					break;
 				}
 				case 4:
-					PixelStorage.a((byte[])inData.Content, inData.Offset, out_buff, out_offset, PixValCount, header.width, allocatePixels: false);
+					PixelConverter.a((byte[])inData.Content, inData.Offset, out_buff, out_offset, PixValCount, header.width, packedIn0: false);
 					break;
 				case 8:
 					System.Array.Copy((byte[])inData.Content, inData.Offset + num, out_buff, out_offset, header.width);

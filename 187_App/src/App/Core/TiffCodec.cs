@@ -164,12 +164,12 @@ namespace App.Core
 				case TiffDataTypes.LONG:
 				case TiffDataTypes.SLONG:
 					count = Math.Min(count, data.Length / 4);
-					n = ArrayResizer.a(count, data, 0, byteOrder);
+					n = ArrayConversions.ToInt32Array(count, data, 0, byteOrder);
 					break;
 				case TiffDataTypes.RATIONAL:
 				case TiffDataTypes.SRATIONAL:
 					count = Math.Min(count, data.Length / 8);
-					ImGearRationalInt[] rationals = ArrayResizer.a(count, data, 0, byteOrder);
+					ImGearRationalInt[] rationals = ArrayConversions.ToRationalArray(count, data, 0, byteOrder);
 					if (count == 1)
 					{
 						n = rationals[0];
@@ -181,7 +181,7 @@ namespace App.Core
 					break;
 				case TiffDataTypes.FLOAT:
 					count = Math.Min(count, data.Length / 4);
-					float[] floats = ArrayResizer.a(count, data, 0);
+					float[] floats = ArrayConversions.ToSingleArray(count, data, 0);
 					if (count == 1)
 					{
 						n = floats[0];
@@ -193,7 +193,7 @@ namespace App.Core
 					break;
 				case TiffDataTypes.DOUBLE:
 					count = Math.Min(count, data.Length / 8);
-					double[] doubles = ArrayResizer.a(count, data, 0);
+					double[] doubles = ArrayConversions.ToDoubleArray(count, data, 0);
 					if (count == 1)
 					{
 						n = doubles[0];
@@ -346,7 +346,7 @@ namespace App.Core
 			}
 			else if (value is ushort[])
 			{
-				n = ArrayResizer.a(count * 2, (ushort[])value, 0, byteOrder);
+				n = ArrayConversions.GetBytes(count * 2, (ushort[])value, 0, byteOrder);
 			}
 			else if (value is short[])
 			{
@@ -354,23 +354,23 @@ namespace App.Core
 			}
 			else if (value is uint[])
 			{
-				n = ArrayResizer.a(count * 4, (uint[])value, 0, byteOrder);
+				n = ArrayConversions.GetBytes(count * 4, (uint[])value, 0, byteOrder);
 			}
 			else if (value is int[])
 			{
-				n = ArrayResizer.a(count * 4, (int[])value, 0, byteOrder);
+				n = ArrayConversions.GetBytes(count * 4, (int[])value, 0, byteOrder);
 			}
 			else if (value is ImGearRationalInt[])
 			{
-				n = ArrayResizer.a(count * 4 * 2, (ImGearRationalInt[])value, 0, byteOrder);
+				n = ArrayConversions.GetBytes(count * 4 * 2, (ImGearRationalInt[])value, 0, byteOrder);
 			}
 			else if (value is float[])
 			{
-				n = ArrayResizer.a(count * 4, (float[])value, 0, byteOrder);
+				n = ArrayConversions.GetBytes(count * 4, (float[])value, 0, byteOrder);
 			}
 			else if (value is double[])
 			{
-				n = ArrayResizer.a(count * 8, (double[])value, 0, byteOrder);
+				n = ArrayConversions.GetBytes(count * 8, (double[])value, 0, byteOrder);
 			}
 			else
 			{
@@ -931,7 +931,7 @@ namespace App.Core
 
 			if (header.PhotoInterp == ImGearPhotoInterpretations.CIELAB)
 			{
-				PixelStorage.b(samplesPerPixel, dib.ChannelDepths, header.Width, data, offset);
+				ConvertSignedLab(samplesPerPixel, dib.ChannelDepths, header.Width, data, offset);
 			}
 
 			// bits per pixel in DIB and TIFF sample
@@ -949,7 +949,7 @@ namespace App.Core
 			}
 			else if (header.BitsPerSample[0] == 12)
 			{
-				PixelStorage.a(data, offset, (short[])raster.Content, raster.Offset, dib.Width * dib.ChannelCount);
+				UnpackTwelveBit(data, offset, (short[])raster.Content, raster.Offset, dib.Width * dib.ChannelCount);
 			}
 		}
 
@@ -1012,7 +1012,7 @@ namespace App.Core
 
 			if (header.PhotoInterp == ImGearPhotoInterpretations.CIELAB)
 			{
-				PixelStorage.b(samplesPerPixel, dib.ChannelDepths, header.Width, data, offset);
+				ConvertSignedLab(samplesPerPixel, dib.ChannelDepths, header.Width, data, offset);
 			}
 
 			if (dib.BitsPerChannel == header.BitsPerSample[0])
@@ -1068,7 +1068,7 @@ namespace App.Core
 
 			int samplesPerPixel = header.SamplesPerPixel;
 
-			int rowLength = ((ArrayDIB)dib).ct();
+			int rowLength = ((ArrayDIB)dib).GetRowStride();
 			int sourceEnd = Math.Min(data.Length, offset + length);
 
 			if (header.BitsPerSample[0] == 16)
@@ -1100,7 +1100,7 @@ namespace App.Core
 			int targetOffset = raster.Offset + channelOffset;
 
 			int samplesPerPixel = header.SamplesPerPixel;
-			int rowLength = ((ArrayDIB)dib).ct();
+			int rowLength = ((ArrayDIB)dib).GetRowStride();
 			int sourceEnd = Math.Min(data.Length, offset + length);
 
 			if (header.BitsPerSample[0] == 8)
@@ -2543,7 +2543,7 @@ namespace App.Core
 				if (base.Metadata.Children.LookUp(ImGearTIFTagIDs.IPTC_NAA) == null)
 				{
 					ImGearMetadataNodeList children = base.Metadata.Children;
-					ImGearMetadataTree iptc = children.LookUp(new Enum[] { ImGearTIFTagIDs.PHOTOSHOP_RESOURCES, ImGearPHOTOSHOPTagIDs.IPTC_NAA, ImGearPHOTOSHOPTagIDs.IPTC_NAA });
+					ImGearMetadataTree iptc = children.LookUp(new Enum[] { ImGearTIFTagIDs.PHOTOSHOP_RESOURCES, ImGearPHOTOSHOPTagIDs.IPTC_NAA, ImGearPHOTOSHOPTagIDs.IPTC_NAA }) as ImGearMetadataTree;
 					if (iptc != null)
 					{
 						ImGearMetadataTree copy = ((ImGearMetadataNode)iptc).Clone() as ImGearMetadataTree;
@@ -2954,7 +2954,7 @@ namespace App.Core
 					ImGearMetadataTree resource = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.DISPLAY_INFO);
 					if (resource != null)
 					{
-						leaf = resource.Children.LookUp(ImGearPHOTOSHOPTagIDs.BIMBYTEARRAY);
+						leaf = resource.Children.LookUp(ImGearPHOTOSHOPTagIDs.BIMBYTEARRAY) as ImGearMetadataLeaf;
 						if (leaf != null)
 						{
 							PhotoshopExtraChannelsInfo = (byte[])leaf.Data;
@@ -2964,7 +2964,7 @@ namespace App.Core
 					resource = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.ALPHA_NAMES);
 					if (resource != null)
 					{
-						leaf = resource.Children.LookUp(ImGearPHOTOSHOPTagIDs.BIMBYTEARRAY);
+						leaf = resource.Children.LookUp(ImGearPHOTOSHOPTagIDs.BIMBYTEARRAY) as ImGearMetadataLeaf;
 						if (leaf != null)
 						{
 							PhotoshopExtraChannelsNames = CreateExtraChannelsNames((byte[])leaf.Data);
@@ -3004,7 +3004,7 @@ namespace App.Core
 				{
 					if (PhotoInterp == ImGearPhotoInterpretations.WHITEZERO || PhotoInterp == ImGearPhotoInterpretations.BLACKZERO)
 					{
-						Palette = RasterMath.b(BitsPerSample[0]);
+						Palette = PaletteHelper.CreateGrayPalette(BitsPerSample[0]);
 					}
 					else
 					{
@@ -3069,7 +3069,7 @@ namespace App.Core
 						case ImGearTIFFBitonalPaletteMode.FIX:
 							if (Palette == null)
 							{
-								Palette = RasterMath.c(BitsPerSample[0]);
+								Palette = PaletteHelper.CreateGrayPalette(BitsPerSample[0]);
 							}
 							else
 							{
@@ -3090,7 +3090,7 @@ namespace App.Core
 						case ImGearTIFFBitonalPaletteMode.KEEP_AS_IS:
 							if (Palette == null)
 							{
-								Palette = RasterMath.a(BitsPerSample[0]);
+								Palette = PaletteHelper.CreateEmptyPalette(BitsPerSample[0]);
 								for (int i = 0; i < Palette.Length; i++)
 								{
 									Palette[i].Red = Palette[i].Green = Palette[i].Blue = 0;
@@ -3100,7 +3100,7 @@ namespace App.Core
 						case ImGearTIFFBitonalPaletteMode.LEGACY:
 							if (Palette == null)
 							{
-								Palette = RasterMath.b(BitsPerSample[0]);
+								Palette = PaletteHelper.CreateGrayPalette(BitsPerSample[0]);
 							}
 							break;
 						default:
@@ -3749,7 +3749,7 @@ namespace App.Core
 				else if (Compression == ImGearTIFFCompression.JPEG)
 				{
 					int[] tableOffsets = new int[SamplesPerPixel];
-					ArrayResizer.d(tableOffsets, 0);
+					ArrayResizer.a(tableOffsets, 0, tableOffsets.Length, 0);
 					short[] samplingFactors = new short[] { 2, 1 };
 					ArrayResizer.a(samplingFactors, 0, samplingFactors.Length, (short)0);
 
@@ -3847,7 +3847,7 @@ namespace App.Core
 				if (displayInfo != null)
 				{
 					resources.Children.Remove(displayInfo);
-					((ImGearMetadataNode)displayInfo).b((ImGearMetadataNode)source);
+					((ImGearMetadataNode)displayInfo).SetParent((ImGearMetadataNode)source);
 				}
 
 				displayInfo = new ImGearMetadataTree(ImGearMetadataFormats.PS_IRB, 1007, "DisplayInfo");
@@ -3859,7 +3859,7 @@ namespace App.Core
 				if (alphaNames != null)
 				{
 					resources.Children.Remove(alphaNames);
-					((ImGearMetadataNode)alphaNames).b((ImGearMetadataNode)source);
+					((ImGearMetadataNode)alphaNames).SetParent((ImGearMetadataNode)source);
 				}
 
 				alphaNames = new ImGearMetadataTree(ImGearMetadataFormats.PS_IRB, 1006, "AlphaNames");
@@ -3942,7 +3942,7 @@ namespace App.Core
 										byte[] iptcData = MetadataSerializer.SaveMetadata((ImGearMetadataTree)node);
 										if (node.Parent != null)
 										{
-											node.en();
+											node.ClearParent();
 										}
 										leaf = new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 33723, iptcData, ImGearNativeDataTypes.INT8, false);
 										break;
@@ -3988,7 +3988,7 @@ namespace App.Core
 						}
 					}
 
-					ImGearMetadataTree iptc = userMetadata.Children.LookUp(new Enum[] { ImGearJPEGTagIDs.APP13, ImGearJPEGTagIDs.PHOTOSHOP, ImGearPHOTOSHOPTagIDs.IPTC_NAA, ImGearPHOTOSHOPTagIDs.IPTC_NAA });
+					ImGearMetadataTree iptc = userMetadata.Children.LookUp(new Enum[] { ImGearJPEGTagIDs.APP13, ImGearJPEGTagIDs.PHOTOSHOP, ImGearPHOTOSHOPTagIDs.IPTC_NAA, ImGearPHOTOSHOPTagIDs.IPTC_NAA }) as ImGearMetadataTree;
 					if (iptc != null)
 					{
 						byte[] iptcData = MetadataSerializer.SaveMetadata(iptc);

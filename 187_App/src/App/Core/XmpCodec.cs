@@ -526,7 +526,7 @@ namespace App.Core
 				{
 					if( ( node.Children[i] is ImGearMetadataTree ) && ( node.Children[i].Name == "rdf:value" ) )
 					{
-						simpleVal = ( node.Children[i] as ImGearMetadataTree ).Children.LookUp(ImGearXMPTagIDs.IGXMP_PropSimpleValue);
+						simpleVal = ( node.Children[i] as ImGearMetadataTree ).Children.LookUp(ImGearXMPTagIDs.IGXMP_PropSimpleValue) as ImGearMetadataLeaf;
 						break;
 					}
 				}
@@ -880,14 +880,14 @@ namespace App.Core
 		private static NamespaceDesc GetPrefixAndValueFromNode( ImGearMetadataTree tree )
 		{
 			string str = null;
-			ImGearMetadataLeaf data = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropName);
+			ImGearMetadataLeaf data = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropName) as ImGearMetadataLeaf;
 			if( data != null )
 			{
 				str = data.Data as string;
 			}
 
 			string uri = null;
-			data = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropValue);
+			data = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropValue) as ImGearMetadataLeaf;
 			if( data != null )
 			{
 				uri = data.Data as string;                    
@@ -1060,7 +1060,7 @@ namespace App.Core
 
 					xmlWriter.WriteStartElement(RDFNamespacePrefix, "li", RDFNamespaceURI);
 
-					ImGearMetadataLeaf lang = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_Lang);
+					ImGearMetadataLeaf lang = tree.Children.LookUp(ImGearXMPTagIDs.IGXMP_Lang) as ImGearMetadataLeaf;
 					if( lang != null )
 					{
 						string langVal = lang.Data as string;
@@ -1106,10 +1106,10 @@ namespace App.Core
 					if( tree.Children[i] is ImGearMetadataTree )
 					{
 						ImGearMetadataTree node = (ImGearMetadataTree)tree.Children[i];
-						ImGearMetadataLeaf val_leaf = node.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropValue);
+						ImGearMetadataLeaf val_leaf = node.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropValue) as ImGearMetadataLeaf;
 						if( ( val_leaf.Data as string ) == name )
 						{
-							val_leaf = node.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropName);
+							val_leaf = node.Children.LookUp(ImGearXMPTagIDs.IGXMP_PropName) as ImGearMetadataLeaf;
 							if( val_leaf == null )
 							{
 								break;
@@ -1142,10 +1142,10 @@ namespace App.Core
 			switch( metaHead.Child.Format )
 			{
 			case ImGearMetadataFormats.TIF:
-				meta = metaHead.LookUpMeta( new Enum[] { ImGearTIFTagIDs.XMP } ) as ImGearMetadataTree;
+				meta = metaHead.FindNode( new Enum[] { ImGearTIFTagIDs.XMP } ) as ImGearMetadataTree;
 				break;
 			case ImGearMetadataFormats.PSD:
-				meta = metaHead.LookUpMeta( new Enum[] { ImGearPSDTagIDs.IGPSD_BasicMetadata, ImGearPSDTagIDs.IGPSD_ResourceBlock, ImGearPSDTagIDs.IGPSD_XMPMetadata } ) as ImGearMetadataTree;
+				meta = metaHead.FindNode( new Enum[] { ImGearPSDTagIDs.IGPSD_BasicMetadata, ImGearPSDTagIDs.IGPSD_ResourceBlock, ImGearPSDTagIDs.IGPSD_XMPMetadata } ) as ImGearMetadataTree;
 				break;
 			case ImGearMetadataFormats.JPG:
 				// In JPEG, the XMP lives in the first APP1 tree that contains an XAPMetadata
@@ -1158,7 +1158,7 @@ namespace App.Core
 						if( jpgTree.Children[i] is ImGearMetadataTree )
 						{
 							ImGearMetadataTree app1 = jpgTree.Children[i] as ImGearMetadataTree;
-							ImGearMetadataTree xapMeta = app1.Children.GetTree( ImGearJPEGTagIDs.IGJPG_XAPMetadata );
+							ImGearMetadataTree xapMeta = app1.Children.GetTree( ImGearJPEGTagIDs.XMP );
 							if( xapMeta != null )
 							{
 								meta = xapMeta;
@@ -1201,7 +1201,7 @@ namespace App.Core
 				break;
 			case ImGearMetadataFormats.PSD:
 				// The PSD path runs through BasicMetadata to a ResourceBlock named "XMP".
-				ImGearMetadataTree resources = meta.GetTree( new IGMetadataTreeDesc[] { new IGMetadataTreeDesc( ImGearMetadataFormats.PSD, ImGearPSDTagIDs.IGPSD_BasicMetadata ),
+				ImGearMetadataTree resources = meta.EnsurePath( new IGMetadataTreeDesc[] { new IGMetadataTreeDesc( ImGearMetadataFormats.PSD, ImGearPSDTagIDs.IGPSD_BasicMetadata ),
 				                                  new IGMetadataTreeDesc( ImGearMetadataFormats.PSD, ImGearPSDTagIDs.IGPSD_ResourceBlock, "XMP" ) } );
 				resources.Children.Remove( (int)ImGearPSDTagIDs.IGPSD_XMPMetadata );
 				if( xmp == null )
@@ -1222,7 +1222,7 @@ namespace App.Core
 						if( jpgTree.Children[i] is ImGearMetadataTree )
 						{
 							ImGearMetadataTree newApp1 = jpgTree.Children[i] as ImGearMetadataTree;
-							ImGearMetadataTree xapMeta = newApp1.Children.GetTree( ImGearJPEGTagIDs.IGJPG_XAPMetadata );
+							ImGearMetadataTree xapMeta = newApp1.Children.GetTree( ImGearJPEGTagIDs.XMP );
 							if( xapMeta != null )
 							{
 								app1 = newApp1;
@@ -1248,7 +1248,7 @@ namespace App.Core
 					                                                 nsURI, ImGearNativeDataTypes.UINT8, true );
 					xapMeta.Children.Add( hdr );
 					xmp.Format = ImGearMetadataFormats.JPG;
-					xmp.Tag = (int)ImGearJPEGTagIDs.IGJPG_XAPMetadata;
+					xmp.Tag = (int)ImGearJPEGTagIDs.XMP;
 					xapMeta.Children.AddOrdered( xmp );
 				}
 				break;

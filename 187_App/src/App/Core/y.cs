@@ -655,7 +655,7 @@ namespace App.Core
 				BmpFormat.BmpFormatOptions options = (BmpFormat.BmpFormatOptions)frmtOptions;
 				result.kh = p;
 				result.ki = (BmpFormat.BmpPageHeader)p.DecodeHeader(igStream, PageNum, true, options);
-				ImGearMetadataNode data = result.ki.a();
+				ImGearMetadataNode data = result.ki.Metadata;
 				// For 32-bit bitfields the stream is moved back 12 bytes, three ints, so that the
 				// pixel data starts at the colour masks.
 				if (this.IsBitFields32(data))
@@ -668,7 +668,7 @@ namespace App.Core
 					ImGearMetadataTree newMD = new ImGearMetadataTree((ImGearMetadataFormats)3, 3);
 					newMD.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)3, 1701, result.a.file_id, (ImGearNativeDataTypes)4, true));
 					newMD.Children.Add(new ImGearMetadataLeaf((ImGearMetadataFormats)3, 1702, result.a.format_count, (ImGearNativeDataTypes)4, true));
-					data = result.ki.a();
+					data = result.ki.Metadata;
 					ImGearMetadataTree mt = (ImGearMetadataTree)data;
 					// Starts at index 1 and skips leaf tags 1 and 117 when copying the bitmap
 					// metadata under the container tree.
@@ -683,7 +683,7 @@ namespace App.Core
 							}
 						}
 					}
-					result.ki.a(newMD);
+					result.ki.Metadata = newMD;
 				}
 			}
 			return result;
@@ -732,7 +732,7 @@ namespace App.Core
 
 			// Takes the bitmap header's metadata for the container header once the page has been
 			// created.
-			header.Metadata = header.ki.a();
+			header.Metadata = header.ki.Metadata;
 
 			return returnValue;
 		}

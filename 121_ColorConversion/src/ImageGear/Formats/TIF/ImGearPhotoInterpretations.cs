@@ -16,5 +16,9 @@ public enum ImGearPhotoInterpretations : short
 	CIELAB = 8,
 	ICC_CIELAB,
 	CFA = -32733,
-	YUV = -30644
+	YUV = -30644,
+	/// <summary>
+	/// LinearRaw (34892 in TIFF/DNG, read as a signed short: the same number as YUV above).
+	/// </summary>
+	LINEAR_RAW = -30644
 }

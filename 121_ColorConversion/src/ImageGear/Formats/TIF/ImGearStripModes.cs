@@ -9,5 +9,8 @@ public enum ImGearStripModes
 	/// the strip modes.
 	/// </summary>
 	TILED_FIXED_SIZE = 0x10,
-	TILED_FIXED_COUNT
+	TILED_FIXED_COUNT,
+	// Named by 187's TIFF codec (new values, only uniqueness matters).
+	TILED_HRXVL,
+	TILED_WRXHL
 }
