@@ -25,6 +25,10 @@ namespace GalraNo.NextMD.Core
 
         public virtual string Name { get; set; }
 
+        /// <summary>Set where the user picked the object in a list.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool IsSelected { get; set; }
+
         public override string ToString()
         {
             return Name;

@@ -9,6 +9,12 @@ namespace GalraNo.NextMD.Core
     // Helpers the portal screens call besides.
     public partial class UtilityFunctions
     {
+        /// <summary>The message of an exception and its inner ones (RecursiveExceptionMessage), under a line telling what was being done.</summary>
+        public static string RecursiveExceptionMessage(Exception ex, string context)
+        {
+            return (string.IsNullOrEmpty(context) ? string.Empty : context + "\r\n") + RecursiveExceptionMessage(ex);
+        }
+
         /// <summary>A time stored in Greenwich time, in this machine's time; null stays null.</summary>
         public static DateTime? GetLocalDateTime(DateTime? universalTime)
         {

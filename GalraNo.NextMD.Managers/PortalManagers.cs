@@ -209,7 +209,7 @@ namespace GalraNo.GaldaRel.Managers
     }
 
     /// <summary>The practice's online profiles (table nx_online_profile), kept as routing nodes.</summary>
-    public class OnlineProfileManager : PortalManagerBase, IOnlineProfileManager
+    public partial class OnlineProfileManager : PortalManagerBase, IOnlineProfileManager
     {
         public OnlineProfileManager(ISession session)
             : base(session)
@@ -305,7 +305,7 @@ namespace GalraNo.GaldaRel.Managers
     }
 
     /// <summary>The practice's users and groups and who belongs to which group (tables nx_security_member, nx_security_group_member).</summary>
-    public class SecurityManager : PortalManagerBase
+    public partial class SecurityManager : PortalManagerBase
     {
         public SecurityManager()
         { }

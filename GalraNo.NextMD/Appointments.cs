@@ -125,7 +125,7 @@ namespace GalraNo.GaldaRel.Contracts
 
     /// <summary>A postal address.</summary>
     [DataContract]
-    public class BaseLocation
+    public partial class BaseLocation
     {
         [DataMember]
         [GalraNo.GaldaRel.Attributes.MaxLength(255)]

@@ -10,7 +10,7 @@ namespace GalraNo.GaldaRel.Documents
     /// Sends documents to a patient's portal chart: a file becomes an export message of type DOCUMENT
     /// for the practice, carrying the file and naming the person.
     /// </summary>
-    public static class DocmentManager
+    public static partial class DocmentManager
     {
         public const string DocumentMessageType = "DOCUMENT";
 

@@ -5,7 +5,7 @@ namespace GalraNo.GaldaRel.Templates
 {
     /// <summary>An EHR template as its catalogue lists it: id, name, and whether it is a demographic template.</summary>
     [Serializable]
-    public class EMRTemplateName : NGWebObject
+    public class EMRTemplateName : GalraNo.GaldaRel.Core.NGWebRowObject
     {
         public EMRTemplateName() { }
 

@@ -6,7 +6,7 @@ namespace GalraNo.GaldaRel.Appointments
 {
     /// <summary>A resource of an appointment (table appointment_members): the physician among them.</summary>
     [Serializable]
-    public class EPMAppointmentMembers : NGWebRowObject
+    public partial class EPMAppointmentMembers : NGWebRowObject
     {
         public EPMAppointmentMembers()
         { }

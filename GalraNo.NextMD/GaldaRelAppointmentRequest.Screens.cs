@@ -43,28 +43,7 @@ namespace GalraNo.GaldaRel.Appointments
         public string AssignedTo { get; set; }
         public EmrPrincipalTypes AssignedToType { get; set; }
 
-        /// <summary>The notes kept on the request (LoadNotes reads them).</summary>
-        public GaldaRelObjectNoteCollection Notes { get; set; }
 
-        public void LoadNotes(ClientDatabaseConnection cdb)
-        {
-            Notes = new GaldaRelObjectNoteCollection();
-            using (System.Data.IDataReader reader = cdb.Query("SELECT row_id, note_text, created_by, create_timestamp FROM nx_object_note WHERE object_id = @object_id ORDER BY create_timestamp",
-                System.Data.CommandBehavior.Default, new SmartParam("@object_id", Id)))
-            {
-                while (reader.Read())
-                {
-                    GaldaRelObjectNote note = new GaldaRelObjectNote();
-                    note.Id = Convert.ToString(reader.GetValue(0));
-                    note.ObjectId = Id;
-                    note.Text = Convert.ToString(reader.GetValue(1));
-                    note.CreatedBy = Convert.ToString(reader.GetValue(2));
-                    if (!reader.IsDBNull(3))
-                        note.CreateTimeStamp = Convert.ToDateTime(reader.GetValue(3));
-                    Notes.Add(note);
-                }
-            }
-        }
 
         public string HttpDecodedReason()
         {

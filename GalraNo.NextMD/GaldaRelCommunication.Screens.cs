@@ -110,7 +110,7 @@ namespace GalraNo.GaldaRel.Communications
         }
 
         /// <summary>A reply to this message addressed to a patient.</summary>
-        public GaldaRelCommunication ComposeReply(NGWebPerson patient)
+        public GaldaRelCommunication ComposeReply(GalraNo.NextMD.Practice.NextMDPatient patient)
         {
             GaldaRelCommunication reply = ComposeReply(false);
             if (patient != null)

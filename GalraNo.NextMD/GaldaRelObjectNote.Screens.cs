@@ -8,6 +8,16 @@ namespace GalraNo.GaldaRel.Practice
         public string CreatedByFirstName { get; set; }
         public string CreatedByLastName { get; set; }
 
+        /// <summary>A note of a kind on an object, by a user.</summary>
+        public GaldaRelObjectNote(NGWebObject onObject, NGWebObject author, string text, GaldaRelObjectNoteTypes type)
+            : this()
+        {
+            ObjectId = onObject.Id;
+            CreatedBy = author == null ? null : author.Id;
+            Text = text;
+            Type = type;
+        }
+
         /// <summary>Writes "First Last (time): text" into the writer's current element, the name in bold.</summary>
         public void WriteHTML(XmlWriter w)
         {

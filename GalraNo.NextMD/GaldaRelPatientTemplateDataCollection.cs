@@ -7,7 +7,7 @@ namespace GalraNo.GaldaRel.Practice
 {
     /// <summary>A patient's answers to the templates of an assignment (table patient_template_data).</summary>
     [Serializable]
-    public class GaldaRelPatientTemplateDataCollection : NGWebArrayList<GaldaRelPatientTemplateData>
+    public partial class GaldaRelPatientTemplateDataCollection : NGWebArrayList<GaldaRelPatientTemplateData>
     {
         public GaldaRelPatientTemplateDataCollection() { }
 

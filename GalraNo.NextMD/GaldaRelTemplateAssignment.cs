@@ -50,7 +50,7 @@ namespace GalraNo.GaldaRel.Templates
 
         public bool DontSentEmailNotification { get; set; }
 
-        public DateTime DateAssigned { get; set; }
+        public DateTime? DateAssigned { get; set; }
 
         /// <summary>
         /// Not stored: the files give no table or columns for a patient's assigned template sets (state,

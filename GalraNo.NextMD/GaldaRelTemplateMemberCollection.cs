@@ -7,7 +7,7 @@ namespace GalraNo.GaldaRel.Practice
 {
     /// <summary>The templates of a template set, in their order (table template_set_member).</summary>
     [Serializable]
-    public class GaldaRelTemplateMemberCollection : NGWebArrayList<GaldaRelTemplateSetMember>
+    public partial class GaldaRelTemplateMemberCollection : NGWebArrayList<GaldaRelTemplateSetMember>
     {
         public GaldaRelTemplateMemberCollection() { }
 

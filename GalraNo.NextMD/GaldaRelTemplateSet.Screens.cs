@@ -27,7 +27,6 @@ namespace GalraNo.GaldaRel.Templates
         public DateTime? UpdateTimeStamp { get; set; }
         /// <summary>What publishing found to warn of (empty where nothing).</summary>
         public string Warnings { get; set; }
-        public GaldaRelObjectNoteCollection Notes { get; set; }
 
         private GaldaRelTemplateMemberCollection m_Templates;
 
@@ -55,25 +54,6 @@ namespace GalraNo.GaldaRel.Templates
             LoadNotes(cdb);
         }
 
-        public void LoadNotes(ClientDatabaseConnection cdb)
-        {
-            Notes = new GaldaRelObjectNoteCollection();
-            using (System.Data.IDataReader reader = cdb.Query("SELECT row_id, note_text, created_by, create_timestamp FROM nx_object_note WHERE object_id = @object_id ORDER BY create_timestamp",
-                System.Data.CommandBehavior.Default, new SmartParam("@object_id", Id)))
-            {
-                while (reader.Read())
-                {
-                    GaldaRelObjectNote note = new GaldaRelObjectNote();
-                    note.Id = Convert.ToString(reader.GetValue(0));
-                    note.ObjectId = Id;
-                    note.Text = Convert.ToString(reader.GetValue(1));
-                    note.CreatedBy = Convert.ToString(reader.GetValue(2));
-                    if (!reader.IsDBNull(3))
-                        note.CreateTimeStamp = Convert.ToDateTime(reader.GetValue(3));
-                    Notes.Add(note);
-                }
-            }
-        }
 
         /// <summary>A copy of the set with its own template list.</summary>
         public object Clone()

@@ -5,7 +5,7 @@ namespace GalraNo.GaldaRel.Templates
 {
     /// <summary>The template sets, deleted ones too where asked.</summary>
     [Serializable]
-    public class GaldaRelTemplateSetCollection : NGWebArrayList<GaldaRelTemplateSet>
+    public partial class GaldaRelTemplateSetCollection : NGWebArrayList<GaldaRelTemplateSet>
     {
         public GaldaRelTemplateSetCollection(ClientDatabaseConnection cdb, bool includeDeleted)
             : base(cdb, "SELECT * FROM template_set" + (includeDeleted ? string.Empty : " WHERE delete_ind = 'N'") + " ORDER BY name")

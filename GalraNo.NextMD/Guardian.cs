@@ -111,7 +111,7 @@ namespace GalraNo.GaldaRel.Guardian
     /// <summary>The person of an id, or of an account. The person's row is read either way; loadChildren is
     /// accepted for the callers that go on to read its addresses (NGWebEmailAddressCollection).</summary>
     [Serializable]
-    public class NGWebPersonCollection : NGWebArrayList<NGWebPerson>
+    public partial class NGWebPersonCollection : NGWebArrayList<NGWebPerson>
     {
         private const string SQL_SELECT = "SELECT * FROM nx_person WHERE row_id = @row_id AND (delete_ind = 'N' OR delete_ind IS NULL)";
 

@@ -10,8 +10,10 @@ namespace GalraNo.GaldaRel.Interop
     {
         bool IsConfigured { get; }
 
-        /// <summary>The practice's evaluation requests (of a user, where one is given) as appointment requests.</summary>
-        GaldaRelAppointmentRequest[] FetchEvaluationRequests(string emrPracticeId);
+        /// <summary>The practice's evaluation requests as the appointment archive lists its items.</summary>
+        EPMAppointment[] FetchEvaluationRequests(string emrPracticeId);
+
+        /// <summary>A user's evaluation requests of the practice as appointment requests.</summary>
         GaldaRelAppointmentRequest[] FetchEvaluationRequests(string emrPracticeId, string userId);
 
         /// <summary>Opens an evaluation request in the order management.</summary>

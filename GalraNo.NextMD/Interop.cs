@@ -9,7 +9,7 @@ namespace GalraNo.GaldaRel.Interop
     /// by its ProgId (registered where the practice management system is installed); where it is not
     /// registered (as on a machine without COM), creating it throws.
     /// </summary>
-    public static class ComObjects
+    public static partial class ComObjects
     {
         private const string EPMNextMDTaskProgId = "NGEPMNextMDTask.NGCEPMAppointmentTask";
 

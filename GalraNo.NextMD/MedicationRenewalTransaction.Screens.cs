@@ -28,7 +28,6 @@ namespace GalraNo.GaldaRel.Medications
         public string EncounterId { get; set; }
         public string AssignedTo { get; set; }
         public EmrPrincipalTypes AssignedToType { get; set; }
-        public GaldaRelObjectNoteCollection Notes { get; set; }
 
         /// <summary>The patient's reason for the request, decoded from the web form.</summary>
         public string getDecodedReason()
@@ -36,25 +35,17 @@ namespace GalraNo.GaldaRel.Medications
             return HttpUtility.HtmlDecode(HttpUtility.UrlDecode(Reason ?? string.Empty));
         }
 
-        /// <summary>Reads the notes kept on the request (table nx_object_note).</summary>
-        public void LoadNotes(ClientDatabaseConnection cdb)
+        /// <summary>The request as a task tells of it: the patient, then each medication asked for (read on the connection).</summary>
+        public string ToString(ClientDatabaseConnection cdb)
         {
-            Notes = new GaldaRelObjectNoteCollection();
-            using (System.Data.IDataReader reader = cdb.Query("SELECT row_id, note_text, created_by, create_timestamp FROM nx_object_note WHERE object_id = @object_id ORDER BY create_timestamp",
-                System.Data.CommandBehavior.Default, new SmartParam("@object_id", Id)))
-            {
-                while (reader.Read())
-                {
-                    GaldaRelObjectNote note = new GaldaRelObjectNote();
-                    note.Id = Convert.ToString(reader.GetValue(0));
-                    note.ObjectId = Id;
-                    note.Text = Convert.ToString(reader.GetValue(1));
-                    note.CreatedBy = Convert.ToString(reader.GetValue(2));
-                    if (!reader.IsDBNull(3))
-                        note.CreateTimeStamp = Convert.ToDateTime(reader.GetValue(3));
-                    Notes.Add(note);
-                }
-            }
+            if (Items == null || Items.Count == 0)
+                LoadChildren(cdb);
+            System.Text.StringBuilder text = new System.Text.StringBuilder();
+            text.Append(PatientLastName).Append(", ").Append(PatientFirstName);
+            foreach (MedicationRenewalItem item in LineItems)
+                text.AppendLine().Append(item.MedicationName);
+            return text.ToString();
         }
+
     }
 }

@@ -8,7 +8,7 @@ namespace GalraNo.GaldaRel.Communications
 {
     /// <summary>A category that patients file their portal messages under (table message_category).</summary>
     [Serializable]
-    public class MessageCategory : NGWebRowObject
+    public partial class MessageCategory : NGWebRowObject
     {
         public MessageCategory()
         { }

@@ -5,7 +5,7 @@ namespace GalraNo.GaldaRel.Communications
 {
     /// <summary>Message categories to be saved together; markDirty marks each one to be saved.</summary>
     [Serializable]
-    public class MessageCategoryCollection : NGWebArrayList<MessageCategory>
+    public partial class MessageCategoryCollection : NGWebArrayList<MessageCategory>
     {
         public MessageCategoryCollection()
         { }

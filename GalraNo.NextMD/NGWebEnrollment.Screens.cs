@@ -24,6 +24,7 @@ namespace GalraNo.GaldaRel.Practice
         public List<NGWebObject> Attachements
         {
             get { return m_Attachements; }
+            set { m_Attachements = value; }
         }
 
         /// <summary>The chart images sent with the enrollment.</summary>

@@ -7,21 +7,18 @@ using GalraNo.NextMD.Data;
 
 namespace GalraNo.GaldaRel.InstantMedicalHistory
 {
-    /// <summary>An instant medical history form a practice offers (table imh_practice_complaints).</summary>
+    /// <summary>An instant medical history form a practice offers (table imh_practice_complaints): a complaint of the catalogue for the practice.</summary>
     [Serializable]
-    public class NGWebIMHPracticeComplaint : NGWebObject
+    public partial class NGWebIMHPracticeComplaint : NGWebIMHComplaints
     {
         public NGWebIMHPracticeComplaint()
         {
-            ParentComplaintID = -1;
-            Gender = NXPracticeID = string.Empty;
+            NXPracticeID = string.Empty;
         }
 
         public NGWebIMHPracticeComplaint(IDataReader reader)
             : base(reader)
         {
-            ParentComplaintID = reader["parent_complaint_id"] is DBNull ? -1 : Convert.ToInt32(reader["parent_complaint_id"]);
-            Gender = Convert.ToString(reader["gender"]);
             NXPracticeID = Convert.ToString(reader["nx_practice_id"]);
         }
 
@@ -41,10 +38,6 @@ namespace GalraNo.GaldaRel.InstantMedicalHistory
             }
             NXPracticeID = nxPracticeId;
         }
-
-        public int ParentComplaintID { get; set; }
-
-        public string Gender { get; set; }
 
         public string NXPracticeID { get; set; }
     }

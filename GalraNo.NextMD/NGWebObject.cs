@@ -15,7 +15,7 @@ namespace GalraNo.GaldaRel
     /// counts no row, else update).
     /// </summary>
     [Serializable]
-    public class NGWebObject : NGWebEntity, ISaveable
+    public partial class NGWebObject : NGWebEntity, ISaveable, INGWebObject
     {
         public NGWebObject()
         {
@@ -82,10 +82,6 @@ namespace GalraNo.GaldaRel
             get { return DeleteInd == "Y"; }
             set { DeleteInd = value ? "Y" : "N"; }
         }
-
-        /// <summary>Set where the user picked the object in a list.</summary>
-        [System.Xml.Serialization.XmlIgnore]
-        public bool IsSelected { get; set; }
 
         /// <summary>Set where a value changed since the object was loaded or saved.</summary>
         [System.Xml.Serialization.XmlIgnore]
@@ -329,9 +325,9 @@ namespace GalraNo.GaldaRel
         }
 
         /// <summary>The objects the user picked.</summary>
-        public List<T> GetSelectedItems()
+        public NGWebArrayList<T> GetSelectedItems()
         {
-            return FindAll(o => o.IsSelected);
+            return new NGWebArrayList<T>(FindAll(o => o.IsSelected));
         }
 
         /// <summary>True where an object of that id is in the list.</summary>

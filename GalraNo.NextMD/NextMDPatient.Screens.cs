@@ -19,6 +19,21 @@ namespace GalraNo.NextMD.Practice
         public string SecurityQuestionText { get; set; }
         public string SecurityQuestionAnswer { get; set; }
 
+        /// <summary>
+        /// The birth date as a date, where the screens show it: DateOfBirth holds it as the person table does
+        /// (text, yyyyMMdd); null where that is empty or no date.
+        /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public DateTime? BirthDate
+        {
+            get
+            {
+                DateTime date;
+                return DateTime.TryParseExact(DateOfBirth ?? string.Empty, "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture,
+                    System.Globalization.DateTimeStyles.None, out date) ? date : (DateTime?)null;
+            }
+        }
+
         /// <summary>The address on two lines: street (and second line), then "City, State Zip".</summary>
         public string BuildAddressString()
         {

@@ -6,7 +6,7 @@ namespace GalraNo.GaldaRel.Medications
 {
     /// <summary>A medication assigned to a patient (table portal_patient_medication), as the portal receives it.</summary>
     [Serializable]
-    public class PatientMedication : NGWebRowObject
+    public partial class PatientMedication : NGWebRowObject
     {
         public PatientMedication()
         { }

@@ -11,7 +11,7 @@ namespace GalraNo.GaldaRel.Medications
     /// maxRecords; the deleted ones alone where asked), or those changed since a time.
     /// </summary>
     [Serializable]
-    public class PatientMedicationCollection : NGWebArrayList<PatientMedication>, IDisposable
+    public partial class PatientMedicationCollection : NGWebArrayList<PatientMedication>, IDisposable
     {
         private const string PendingSql = "SELECT m.* FROM portal_patient_medication m WHERE m.delete_ind = @delete_ind AND EXISTS (SELECT 1 FROM export_audit a " +
             "WHERE a.uniq_id = m.row_id AND a.item_type = @item_type AND a.export_status = @pending) ORDER BY m.modify_timestamp";

@@ -145,7 +145,7 @@ namespace GalraNo.NextMD.Practice
 
     /// <summary>Patients picked or found for the portal screens.</summary>
     [Serializable]
-    public class NextMDPatientCollection : List<NextMDPatient>
+    public partial class NextMDPatientCollection : List<NextMDPatient>
     {
         public NextMDPatientCollection()
         { }

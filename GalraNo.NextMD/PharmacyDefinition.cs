@@ -6,7 +6,7 @@ namespace GalraNo.GaldaRel.Practice
 {
     /// <summary>A pharmacy of the site's list (table pharmacy_definition), sent to each enterprise.</summary>
     [Serializable]
-    public class PharmacyDefinition : NGWebRowObject
+    public partial class PharmacyDefinition : NGWebRowObject, GalraNo.GaldaRel.Medications.IPharmacyInfo
     {
         public PharmacyDefinition()
         { }

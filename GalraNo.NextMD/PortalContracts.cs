@@ -159,7 +159,14 @@ namespace GalraNo.GaldaRel
 
         public NGWebEntity User { get; set; }
 
-        public string CurrentUserId { get; set; }
+        private string m_CurrentUserId;
+
+        /// <summary>The EMR id of the user signed in (CurrentUser's, unless one was set).</summary>
+        public string CurrentUserId
+        {
+            get { return !string.IsNullOrEmpty(m_CurrentUserId) || CurrentUser == null ? m_CurrentUserId : CurrentUser.Id; }
+            set { m_CurrentUserId = value; }
+        }
 
         public string Environment { get; set; }
 
@@ -169,9 +176,21 @@ namespace GalraNo.GaldaRel
 
         public GaldaRelEnterprise CurrentEnterprise { get; set; }
 
-        public string CurrentPracticeEmrId { get; set; }
+        private string m_CurrentPracticeEmrId;
+        private string m_CurrentEnterpriseEmrId;
 
-        public string CurrentEnterpriseEmrId { get; set; }
+        /// <summary>The EMR ids of the practice and enterprise worked on (CurrentPractice's and CurrentEnterprise's, unless set).</summary>
+        public string CurrentPracticeEmrId
+        {
+            get { return !string.IsNullOrEmpty(m_CurrentPracticeEmrId) || CurrentPractice == null ? m_CurrentPracticeEmrId : CurrentPractice.PracticeId; }
+            set { m_CurrentPracticeEmrId = value; }
+        }
+
+        public string CurrentEnterpriseEmrId
+        {
+            get { return !string.IsNullOrEmpty(m_CurrentEnterpriseEmrId) || CurrentEnterprise == null ? m_CurrentEnterpriseEmrId : CurrentEnterprise.EMRId; }
+            set { m_CurrentEnterpriseEmrId = value; }
+        }
 
         /// <summary>The host program the screens run in.</summary>
         public enum ApplicationType
@@ -266,7 +285,7 @@ namespace GalraNo.GaldaRel.Contracts
     /// profiles): what it stands for (NodeType, NodeObjectId) and its parent node.
     /// </summary>
     [Serializable]
-    public class GaldaRelRoutingNode : NGWebRowObject
+    public class GaldaRelRoutingNode : GalraNo.GaldaRel.Core.NGWebNameValuePair
     {
         public GaldaRelRoutingNode()
         {
@@ -337,7 +356,7 @@ namespace GalraNo.GaldaRel.Contracts
     }
 
     [Serializable]
-    public class ApptCancelReason : NGWebRowObject
+    public class ApptCancelReason : NGWebNameValuePair
     {
         public ApptCancelReason() { }
         public ApptCancelReason(IDataReader reader) : base(reader) { }
@@ -356,7 +375,7 @@ namespace GalraNo.GaldaRel.Contracts
     }
 
     [Serializable]
-    public class EPMEvents : NGWebNameValuePair
+    public partial class EPMEvents : NGWebNameValuePair
     {
         public EPMEvents() { }
         public EPMEvents(IDataReader reader) : base(reader) { }
@@ -411,7 +430,7 @@ namespace GalraNo.GaldaRel.Contracts
     }
 
     [Serializable]
-    public class Provider : NGWebNameValuePair
+    public partial class Provider : NGWebNameValuePair
     {
         public Provider() { }
         public Provider(IDataReader reader) : base(reader) { }
@@ -763,11 +782,14 @@ namespace GalraNo.GaldaRel.Documents
     public interface IEmrPatientDocument
     {
         string EncounterId { get; }
+        // What the document pickers read and set besides.
+        string Name { get; }
+        bool IsSelected { get; set; }
     }
 
     /// <summary>A chart item of a patient at a practice, read from one of the chart tables.</summary>
     [Serializable]
-    public class EmrChartItem : NGWebRowObject, IEmrPatientDocument
+    public partial class EmrChartItem : NGWebRowObject, IEmrPatientDocument
     {
         public EmrChartItem() { }
         public EmrChartItem(IDataReader reader) : base(reader) { }
@@ -795,14 +817,14 @@ namespace GalraNo.GaldaRel.Documents
     }
 
     [Serializable]
-    public class EMRPatientDocument : EmrChartItem
+    public partial class EMRPatientDocument : EmrChartItem
     {
         public EMRPatientDocument() { }
         public EMRPatientDocument(IDataReader reader) : base(reader) { }
     }
 
     [Serializable]
-    public class EMRImage : EmrChartItem
+    public partial class EMRImage : EmrChartItem
     {
         public EMRImage() { }
         public EMRImage(IDataReader reader) : base(reader) { }
@@ -838,13 +860,13 @@ namespace GalraNo.GaldaRel.Documents
         { }
     }
 
-    public class EMRCrystalReportCollection : EmrChartItemCollection<EMRCrystalReport>
+    public partial class EMRCrystalReportCollection : EmrChartItemCollection<EMRCrystalReport>
     {
         public EMRCrystalReportCollection(ClientDatabaseConnection cdb, string patientId, string practiceId)
             : base(cdb, "nx_emr_crystal_report", patientId, practiceId) { }
     }
 
-    public class EMRPatientDocumentCollection : EmrChartItemCollection<EMRPatientDocument>
+    public partial class EMRPatientDocumentCollection : EmrChartItemCollection<EMRPatientDocument>
     {
         public EMRPatientDocumentCollection(ClientDatabaseConnection cdb, string practiceId, string patientId)
             : base(cdb, "nx_emr_patient_document", patientId, practiceId) { }
@@ -868,7 +890,7 @@ namespace GalraNo.GaldaRel.Documents
             : base(cdb, "nx_patient_email", patientId, practiceId) { }
     }
 
-    public class PatientEducationCollection : EmrChartItemCollection<PatientEducation>
+    public partial class PatientEducationCollection : EmrChartItemCollection<PatientEducation>
     {
         public PatientEducationCollection(ClientDatabaseConnection cdb, string patientId, string practiceId)
             : base(cdb, "nx_patient_education_item", patientId, practiceId) { }

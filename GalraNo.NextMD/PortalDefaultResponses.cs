@@ -19,7 +19,9 @@ namespace GalraNo.GaldaRel.Practice
         CommentOfForm = 6,
         Workflow = 7,
         Messages = 8,
-        MESSAGE_CENTER = 9
+        MESSAGE_CENTER = 9,
+        // The notes of the message form; no source gives its value: only uniqueness matters.
+        enNotes = 10
     }
 
     /// <summary>
@@ -27,7 +29,7 @@ namespace GalraNo.GaldaRel.Practice
     /// filed under a screen's category and a sub-category the user names.
     /// </summary>
     [Serializable]
-    public class GaldaRelPracticeDefaultResponse : GaldaRelPracticeWebText
+    public partial class GaldaRelPracticeDefaultResponse : GaldaRelPracticeWebText
     {
         /// <summary>The sub-category of the general responses, listed first.</summary>
         public const string GeneralSubCategory = "General";
@@ -114,7 +116,7 @@ namespace GalraNo.GaldaRel.Practice
     /// of every category or of one.
     /// </summary>
     [Serializable]
-    public class GaldaRelPracticeDefaultResponseCollection : NGWebArrayList<GaldaRelPracticeDefaultResponse>
+    public partial class GaldaRelPracticeDefaultResponseCollection : NGWebArrayList<GaldaRelPracticeDefaultResponse>
     {
         private const string SQL_SELECT = "SELECT * FROM nx_practice_default_response WHERE nx_practice_id = @nx_practice_id AND delete_ind = 'N' AND (owner_id = @practice_owner OR owner_id = @owner_id)";
 
@@ -196,15 +198,13 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>The default responses of one category, as the practice screen lists them.</summary>
     [Serializable]
-    public class GaldaRelPracticeDefaultResponseCategory
+    public class GaldaRelPracticeDefaultResponseCategory : NGWebObject
     {
         public GaldaRelPracticeDefaultResponseCategory()
         {
             Name = string.Empty;
             Responses = new GaldaRelPracticeDefaultResponseCollection();
         }
-
-        public string Name { get; set; }
 
         public DefaultResponseCategory Category { get; set; }
 
@@ -214,5 +214,10 @@ namespace GalraNo.GaldaRel.Practice
     [Serializable]
     public class GaldaRelPracticeDefaultResponseCategoryCollection : List<GaldaRelPracticeDefaultResponseCategory>
     {
+        /// <summary>The category of that kind (the practice screen adds a response to it); null where there is none.</summary>
+        public GaldaRelPracticeDefaultResponseCategory this[DefaultResponseCategory category]
+        {
+            get { return Find(c => c.Category == category); }
+        }
     }
 }

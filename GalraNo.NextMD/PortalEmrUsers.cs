@@ -97,7 +97,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A group of EMR users of a practice and its members.</summary>
     [Serializable]
-    public class EmrUserGroup : NGWebObject
+    public class EmrUserGroup : EmrPrincipal
     {
         public EmrUserGroup()
         {

@@ -57,6 +57,8 @@ namespace GalraNo.GaldaRel.Appointments
         ReplyReceived = 16,
         PatientCanceled = 17,
         CancelledApptNotification = 18,
+        // Requests the EMR work-flow grid lists together with the new ones; no source gives its value.
+        Grouped = 19,
         Cancelled = Canceled
     }
 
@@ -80,7 +82,7 @@ namespace GalraNo.GaldaRel.Communications
 
     /// <summary>A node of a practice's routing tree for one kind of message (a row of nx_routing_rule).</summary>
     [Serializable]
-    public class GaldaRelRoutingTreeNode : GaldaRelRoutingNode
+    public partial class GaldaRelRoutingTreeNode : GaldaRelRoutingNode
     {
         public GaldaRelRoutingTreeNode()
         { }
@@ -92,7 +94,7 @@ namespace GalraNo.GaldaRel.Communications
 
     /// <summary>The routing tree of a practice for one message category: its nodes, not deleted.</summary>
     [Serializable]
-    public class GaldaRelRoutingTree : NGWebArrayList<GaldaRelRoutingTreeNode>
+    public partial class GaldaRelRoutingTree : NGWebArrayList<GaldaRelRoutingTreeNode>
     {
         private const string SQL_SELECT = "SELECT * FROM nx_routing_rule WHERE nx_practice_id = @nx_practice_id AND message_category = @message_category AND delete_ind = 'N'";
 

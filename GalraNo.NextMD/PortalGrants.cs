@@ -11,7 +11,7 @@ namespace GalraNo.GaldaRel.Guardian
     /// of its record (the securable) at a practice (table nx_grant).
     /// </summary>
     [Serializable]
-    public class NGWebGrant : NGWebObject
+    public partial class NGWebGrant : NGWebObject
     {
         /// <summary>How far the access goes (stored as the number).</summary>
         public enum AccessLevelType

@@ -58,7 +58,7 @@ namespace GalraNo.GaldaRel.Data
             : base(session, configProvider, sessionState) { }
     }
 
-    public class RoutingNodeData : PortalHandlerDataLayer
+    public partial class RoutingNodeData : PortalHandlerDataLayer
     {
         public RoutingNodeData(ISession session, IConfigurationProvider configProvider, ISessionProvider sessionState)
             : base(session, configProvider, sessionState) { }
@@ -376,7 +376,7 @@ namespace GalraNo.GaldaRel.Communications
         }
     }
 
-    [Serializable] public class MsgRoutingExport : NGWebObject { }
+    [Serializable] public partial class MsgRoutingExport : NGWebObject { }
 }
 
 namespace GalraNo.GaldaRel.Statements
@@ -1186,7 +1186,7 @@ namespace GalraNo.GaldaRel.Templates
     }
 
     /// <summary>The step the EHR runs on a form's data before the form is assigned to a patient.</summary>
-    public static class GaldaRelTemplateDataImportEngine
+    public static partial class GaldaRelTemplateDataImportEngine
     {
         /// <summary>Nothing is done to the data before assignment here: the EHR's own step is not part of the portal.</summary>
         public static void PreAssignmentEvent(object dsnEntry, string data, GaldaRelTemplateAssignment assignment, GaldaRelTemplateSetMember member)

@@ -60,7 +60,10 @@ namespace GalraNo.GaldaRel.Practice
         Practice,
         Text,
         Undetermined,
-        Unspecified
+        Unspecified,
+        // The kinds the portal services and the enrollment inbox give a note; no source gives their values: only uniqueness matters.
+        Default,
+        Note
     }
 
     /// <summary>A note on an object (a patient...), added on the server and sent to the site as ADD_NOTE.</summary>
@@ -112,7 +115,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>The notes of an object, oldest first: the thread the screens show and add comments to.</summary>
     [Serializable]
-    public class GaldaRelObjectNoteCollection : NGWebArrayList<GaldaRelObjectNote>
+    public partial class GaldaRelObjectNoteCollection : NGWebArrayList<GaldaRelObjectNote>
     {
     }
 
@@ -799,7 +802,7 @@ namespace GalraNo.GaldaRel.Medications
 
     /// <summary>The renewal request of an id.</summary>
     [Serializable]
-    public class MedRenewalTransCollection : NGWebArrayList<MedicationRenewalTransaction>
+    public partial class MedRenewalTransCollection : NGWebArrayList<MedicationRenewalTransaction>
     {
         public MedRenewalTransCollection()
         { }
@@ -814,7 +817,7 @@ namespace GalraNo.GaldaRel.Documents
 {
     /// <summary>That a patient's document was read, and by whom and when; sent to the site as DOC_HIST.</summary>
     [Serializable]
-    public class GaldaRelDocumentAction : NGWebObject
+    public partial class GaldaRelDocumentAction : NGWebObject
     {
         public GaldaRelDocumentAction()
         {

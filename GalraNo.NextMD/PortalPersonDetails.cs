@@ -7,7 +7,7 @@ namespace GalraNo.GaldaRel.Guardian
 {
     /// <summary>A postal address of a portal person.</summary>
     [Serializable]
-    public class NGWebPersonAddress : NGWebObject
+    public partial class NGWebPersonAddress : NGWebObject
     {
         /// <summary>What the address is for.</summary>
         public enum AddressType
@@ -86,7 +86,9 @@ namespace GalraNo.GaldaRel.Guardian
             Home,
             Work,
             Mobile,
-            Fax
+            Fax,
+            // No kind given (the template samples); no source gives its value: only uniqueness matters.
+            None
         }
 
         public NGWebPhoneNumber()

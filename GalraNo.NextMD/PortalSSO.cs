@@ -147,7 +147,7 @@ namespace GalraNo.GaldaRel.Practice
 {
     /// <summary>A practice a patient belongs to, for the patient's enrollment.</summary>
     [Serializable]
-    public class GaldaRelPatientPractice : NGWebObject
+    public partial class GaldaRelPatientPractice : NGWebObject
     {
         public GaldaRelPatientPractice()
         { }
@@ -176,7 +176,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A person of a single sign-on practice, with the portal practice it is enrolled through.</summary>
     [Serializable]
-    public class GaldaRelPatient : NextMDPatient
+    public partial class GaldaRelPatient : NextMDPatient
     {
         public GaldaRelPatient()
         {
@@ -224,7 +224,7 @@ namespace GalraNo.GaldaRel.Practice
     }
 
     /// <summary>The persons of single sign-on practices that are not yet enrolled on the portal.</summary>
-    public class GaldaRelPatientCollection : List<GaldaRelPatient>
+    public partial class GaldaRelPatientCollection : List<GaldaRelPatient>
     {
         private const string Select = "SELECT p.person_id, p.person_nbr, p.first_name, p.last_name, p.date_of_birth, p.enterprise_id, pp.nx_practice_id, pr.practice_name " +
             "FROM person p JOIN portal_practices pp ON pp.enterprise_id = p.enterprise_id AND pp.practice_id = p.practice_id " +

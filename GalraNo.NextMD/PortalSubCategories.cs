@@ -85,7 +85,7 @@ namespace GalraNo.GaldaRel.Communications
 
     /// <summary>The sub-categories of a practice for one message category, deleted ones included (the screens offer to undelete them).</summary>
     [Serializable]
-    public class MsgSubCategoriesCollection : NGWebArrayList<MsgSubCategory>
+    public partial class MsgSubCategoriesCollection : NGWebArrayList<MsgSubCategory>
     {
         private const string SQL_SELECT = "SELECT * FROM nx_msg_sub_category WHERE nx_practice_id = @nx_practice_id AND message_category = @message_category ORDER BY name";
 

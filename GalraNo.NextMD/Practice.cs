@@ -14,7 +14,7 @@ namespace GalraNo.GaldaRel.Practice
     /// practice and enterprise, and the person.
     /// </summary>
     [Serializable]
-    public class EmrUser : NGWebObject
+    public partial class EmrUser : EmrPrincipal
     {
         public EmrUser()
         {
@@ -154,10 +154,14 @@ namespace GalraNo.GaldaRel.Practice
 
         public string NxSystemId { get; set; }
 
-        /// <summary>Whether the practice is on the portal: it has its portal enterprise.</summary>
+        private bool? m_GaldaRelEnabled;
+
+        /// <summary>Whether the practice is on the portal: it has its portal enterprise, unless the practice screen set it.</summary>
+        [System.Xml.Serialization.XmlIgnore]
         public bool GaldaRelEnabled
         {
-            get { return !string.IsNullOrEmpty(NxEnterpriseId); }
+            get { return m_GaldaRelEnabled ?? !string.IsNullOrEmpty(NxEnterpriseId); }
+            set { m_GaldaRelEnabled = value; }
         }
 
         public string HomeLinkUrl { get; set; }
@@ -498,7 +502,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>The system a heartbeat reports on.</summary>
     [Serializable]
-    public class GaldaRelSystem : NGWebObject
+    public partial class GaldaRelSystem : NGWebObject
     {
         public GaldaRelSystem()
         { }

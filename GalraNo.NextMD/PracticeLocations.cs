@@ -13,8 +13,11 @@ namespace GalraNo.GaldaRel.Practice
 {
     /// <summary>One open period of a day, from its start up to (not including) its end; an end of 0:00 is midnight.</summary>
     [Serializable]
-    public class HoursOfOperationTimeBlock
+    public partial class HoursOfOperationTimeBlock
     {
+        /// <summary>The hour the hours-of-operation grids start at (midnight; the grid's StartAt changes it).</summary>
+        public const short StartAt = 0;
+
         public HoursOfOperationTimeBlock(short fromHour, short fromMinute, short toHour, short toMinute)
         {
             FromHour = fromHour;
@@ -66,7 +69,7 @@ namespace GalraNo.GaldaRel.Practice
     /// The open hours of one day of a location: its blocks, stored as "9:00 - 12:00|13:00 - 17:00".
     /// </summary>
     [Serializable]
-    public class HoursOfOperation : List<HoursOfOperationTimeBlock>
+    public partial class HoursOfOperation : List<HoursOfOperationTimeBlock>
     {
         /// <summary>Reads the stored form; an empty text is a closed day.</summary>
         public static HoursOfOperation Parse(string text)
@@ -140,7 +143,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A location of a practice (table nx_location): its address, phones and open hours a day.</summary>
     [Serializable]
-    public class GaldaRelLocation : NGWebObject
+    public partial class GaldaRelLocation : NGWebObject
     {
         public GaldaRelLocation()
         {
@@ -289,7 +292,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>The locations of the client database or of one practice, not deleted.</summary>
     [Serializable]
-    public class GaldaRelLocationCollection : NGWebArrayList<GaldaRelLocation>
+    public partial class GaldaRelLocationCollection : NGWebArrayList<GaldaRelLocation>
     {
         private const string SQL_ALL = "SELECT * FROM nx_location WHERE delete_ind = 'N'";
         private const string SQL_SELECT = "SELECT * FROM nx_location WHERE practice_id = @practice_id AND delete_ind = 'N' ORDER BY name";
@@ -313,7 +316,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A provider of a practice as the portal lists it (table nx_provider).</summary>
     [Serializable]
-    public class GaldaRelProvider : NGWebObject
+    public partial class GaldaRelProvider : NGWebObject
     {
         public GaldaRelProvider()
         {
@@ -360,6 +363,7 @@ namespace GalraNo.GaldaRel.Practice
                 case "PROVIDER_ID": ProviderID = val; return true;
                 case "LAST_NAME": LastName = val; return true;
                 case "FIRST_NAME": FirstName = val; return true;
+                case "RENDERING_IND": Rendering = val == "Y"; return true;
                 default: return base.SetValue(index, ref reader);
             }
         }
@@ -394,7 +398,7 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>The providers of a practice, not deleted, by name.</summary>
     [Serializable]
-    public class GaldaRelProvidersCollection : NGWebArrayList<GaldaRelProvider>
+    public partial class GaldaRelProvidersCollection : NGWebArrayList<GaldaRelProvider>
     {
         public GaldaRelProvidersCollection()
         { }

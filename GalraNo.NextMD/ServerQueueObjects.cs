@@ -15,7 +15,7 @@ namespace GalraNo.GaldaRel.Appointments
 {
     /// <summary>The appointments (table nx_appointment) whose reminder is not yet sent, up to a date.</summary>
     [Serializable]
-    public class EPMAppointmentCollection : List<EPMAppointment>
+    public partial class EPMAppointmentCollection : List<EPMAppointment>
     {
         public EPMAppointmentCollection()
         { }

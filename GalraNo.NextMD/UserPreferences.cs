@@ -53,6 +53,18 @@ namespace GalraNo.GaldaRel.Practice
             if (m_Changed.Count == 0)
                 return;
             using (ClientDatabaseConnection cdb = new ClientDatabaseConnection())
+                Save(cdb, null);
+        }
+
+        /// <summary>Writes the changed items on a connection, as Save does (the screens name the kind of item they saved).</summary>
+        public void Save<T>(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            Save(cdb, currentUser);
+        }
+
+        /// <summary>Writes the changed items on a connection (in its transaction).</summary>
+        public void Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
             {
                 foreach (Item item in m_Changed.Values)
                 {

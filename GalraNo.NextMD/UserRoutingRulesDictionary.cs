@@ -11,7 +11,7 @@ namespace GalraNo.GaldaRel.Communications
 {
     /// <summary>A user's routing rules of some message categories, by rule id, with the messages waiting for each.</summary>
     [Serializable]
-    public class UserRoutingRulesDictionary : Dictionary<string, UserRoutingRule>
+    public partial class UserRoutingRulesDictionary : Dictionary<string, UserRoutingRule>
     {
         public UserRoutingRulesDictionary() { }
 

@@ -35,7 +35,17 @@ namespace GalraNo.GaldaRel.Auditing
             // has no text for them. No source gives their numbers, so they take the next ones.
             NXPP,
             NCSWEB,
-            DB
+            DB,
+            // The portal screens (011) name the host they run in: the practice management host as
+            // scheduling/document, the EHR host as clinical/clinical record (second names of EPM and EHR).
+            SCHEDULING = EPM,
+            Document = EPM,
+            CLINICAL = EHR,
+            ClinicalRecord = EHR,
+            // Where a message is delivered (011's message grid); GetSourceApp has no text for them, no
+            // source gives their numbers, so they take the next ones.
+            DAL = DB + 1,
+            DRAL
         }
 
         #region Methods

@@ -383,7 +383,7 @@ namespace GalraNo.GaldaRel
 		/// <param name="tree">The <see cref="TreeView"/> to search.</param>
 		/// <param name="tagValue">The object to test Tag for.</param>
 		/// <returns>The <see cref="TreeNode"/> whose <see cref="TreeNode.Tag"/> property is a reference match to <paramref name="tagValue"/>.</returns>
-		public static TreeNode TvFindNodeByTag(TreeView tree, object tagValue)
+		public static TreeNode TvFindNodeByTag(this TreeView tree, object tagValue)
 		{
 			// linear search
 			foreach (TreeNode n in TvGetFlatNodeList(tree))
@@ -484,7 +484,7 @@ namespace GalraNo.GaldaRel
 		/// </summary>
 		/// <param name="node">The root node, whose children are also set by this method.</param>
 		/// <param name="value">The new foreground color.</param>
-		public static void TvSetNodeForeColorRecursive(TreeNode node, Color value)
+		public static void TvSetNodeForeColorRecursive(this TreeNode node, Color value)
 		{
 			node.ForeColor = value;
 
@@ -497,7 +497,7 @@ namespace GalraNo.GaldaRel
 		/// </summary>
 		/// <param name="node">The root node, whose children are also set by this method.</param>
 		/// <param name="f">The new font to give to this node and children.</param>
-		public static void TvSetNodeFontRecursive(TreeNode node, Font f)
+		public static void TvSetNodeFontRecursive(this TreeNode node, Font f)
 		{
 			node.NodeFont = f;
 
@@ -509,7 +509,7 @@ namespace GalraNo.GaldaRel
 		/// Selects a node and expands all parent nodes.
 		/// </summary>
 		/// <param name="node">The node to select.</param>
-		public static void TvSetSelectedNode(TreeNode node)
+		public static void TvSetSelectedNode(this TreeNode node)
 		{
 			if (node != null)
 			{

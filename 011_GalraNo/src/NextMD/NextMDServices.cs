@@ -301,7 +301,7 @@ namespace GalraNo.NextMD
                             ExceptionHandler.ShowGUI = false;
                             ExceptionHandler.HandleException(ex);//do not hang up the user
                         }
-                        if (!outParam.Value.IsNull) eventDuration = outParam.Value.GetInt32();
+                        if (!(outParam.Value as GalraNo.Data.SmartValue ?? new GalraNo.Data.SmartValue(outParam.Value)).IsNull) eventDuration = (outParam.Value as GalraNo.Data.SmartValue ?? new GalraNo.Data.SmartValue(outParam.Value)).GetInt32();
                     }
                 }
             }
@@ -577,7 +577,7 @@ namespace GalraNo.NextMD
            
             // The document manager is initialised last, after the practice and user are known, and
             // it is given the session as an ISession.
-            GalraNo.NextMD.Documents.DocmentManager.Initialize(DB, m_Session.CurrentUser,
+            GalraNo.GaldaRel.Documents.DocmentManager.Initialize(DB, m_Session.CurrentUser,
                 m_Session.CurrentPractice, (ISession)m_Session);
 
         }
@@ -2103,7 +2103,7 @@ namespace GalraNo.NextMD
                 }
                 else
                 {
-                    NGWebIMHComplaints complaints = new NGWebIMHComplaints(context.DB, imhFormId);
+                    NGWebIMHComplaints complaints = new NGWebIMHComplaints(context.DB, imhFormId.ToString());
                     NGWebQuestionnaireState state = new NGWebQuestionnaireState();
                     state.NXPatientID = patient;
 
@@ -4118,8 +4118,8 @@ namespace GalraNo.NextMD
                     request.PracticeID = practiceId;
                     request.Status = PHRRequest.RequestStatus.Completed;
 
-                    PHRDocument doc = new PHRDocument();
-                    doc.RequestID = request.Id;
+                    GalraNo.NextMD.PHR.PHRDocument doc = new GalraNo.NextMD.PHR.PHRDocument();
+                    doc.RequestId = request.Id;
                     doc.Content = content;
                     doc.Id = documentId;
 

@@ -76,6 +76,15 @@ namespace Infragistics.Win.UltraWinDock
         public string TextTab { get; set; } = string.Empty;
         public void Pin() { Pinned = true; }
 
+        /// <summary>Floats the pane (or docks it back) at the bounds given; the pane's control takes those bounds.</summary>
+        public void Float(bool keepDocked, Rectangle floatingBounds)
+        {
+            Floating = !keepDocked;
+            if (Control != null && Floating) Control.Bounds = floatingBounds;
+        }
+
+        public bool Floating { get; private set; }
+
         public bool Closed
         {
             get { return m_Closed; }

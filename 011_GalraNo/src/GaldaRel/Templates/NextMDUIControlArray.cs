@@ -268,7 +268,7 @@ namespace GalraNo.GaldaRel.Templates
                                         {
                                             GaldaRelTemplateUIControl t = (GaldaRelTemplateUIControl)controls.FindByTableName(targets[i]);
                                             TemplateConditionalExpression tc = new TemplateConditionalExpression(values[i]);
-                                            tc.SubstituteValues(data.Data);
+                                            tc.SubstituteValues(data.DataTables);
                                             object returnValue = tc.Calculate();
                                             if (t != null)
                                             {
@@ -276,13 +276,13 @@ namespace GalraNo.GaldaRel.Templates
                                                 // the patient data so later conditions see the new
                                                 // value.
                                                 t.SetValue(returnValue.ToString());
-                                                data.Data[t.Field.TableName].Fields[t.Field.Name].Value = returnValue.ToString();
+                                                data.DataTables[t.Field.TableName].Fields[t.Field.Name].Value = returnValue.ToString();
                                             }
                                             else
                                             {
                                                 // With no matching control, only the data store is
                                                 // written, keyed by the expression text.
-                                                data.Data.SetValue(values[i], returnValue.ToString());
+                                                data.DataTables.SetValue(values[i], returnValue.ToString());
                                             }
                                         }
                                     }
@@ -313,7 +313,7 @@ namespace GalraNo.GaldaRel.Templates
             {
                 if (string.IsNullOrEmpty(b.Condition)) return true;
                 TemplateConditionalExpression tc = new TemplateConditionalExpression(b.Condition);
-                tc.SubstituteValues(data.Data);
+                tc.SubstituteValues(data.DataTables);
                 return tc.Evaluate();
             }
             catch (Exception ex)

@@ -73,7 +73,7 @@ namespace GalraNo.GaldaRel.Templates
 
     /// <summary>An EHR template: its fields by id, its size and background.</summary>
     [Serializable]
-    public class EMRTemplate : NGWebObject
+    public partial class EMRTemplate : NGWebObject
     {
         public EMRTemplate()
         {

@@ -243,7 +243,7 @@ namespace GalraNo.GaldaRel.UI
         {
             if (!string.IsNullOrEmpty(sImage))
             {
-                string sPath = GalraNo.GaldaRel.UI.UtilityFunctions.GetExecutableFolder();
+                string sPath = GalraNo.NextMD.Core.UtilityFunctions.GetExecutableFolder();
                 sPath = Path.Combine(sPath, sImage);
                 sImage = "<br><br><ul><img src=\"" + (File.Exists(sPath) ? "file:///" : "https://www.portal.example/_App_Images/") + sImage + "\"></ul><br><br>";
             }

@@ -96,7 +96,7 @@ namespace GalraNo.GaldaRel.UI
 				return;
 			}
 
-			GaldaRelSessionGlobals glob   =   (GaldaRelSessionGlobals) m_Parent.GetService(typeof(GaldaRelSessionGlobals));
+			GaldaRelSessionGlobals glob   =   (GaldaRelSessionGlobals) ((IServiceProvider)m_Parent).GetService(typeof(GaldaRelSessionGlobals));
 
 			if ( glob == null ) {
 				return;
@@ -151,7 +151,7 @@ namespace GalraNo.GaldaRel.UI
 				return;
 			}
 
-			GaldaRelSessionGlobals glob   =   (GaldaRelSessionGlobals) m_Parent.GetService(typeof(GaldaRelSessionGlobals));
+			GaldaRelSessionGlobals glob   =   (GaldaRelSessionGlobals) ((IServiceProvider)m_Parent).GetService(typeof(GaldaRelSessionGlobals));
 
 			if ( glob == null ) {
 				return;

@@ -61,7 +61,7 @@ namespace GalraNo.GaldaRel.UI
                         {                            
                             // Assumes the saved data holds both the field's table and the field
                             // itself; fields with no table name are left at their default.
-                            string value = data.Data[c.Field.TableName].Fields[c.Field.Name].Value;
+                            string value = data.DataTables[c.Field.TableName].Fields[c.Field.Name].Value;
                             c.SetValue( value );                                                        
                         }
                     }

@@ -342,9 +342,9 @@ namespace GalraNo.GaldaRel.UI
 
             if (patient != null)
             {
-                if (patient.DateOfBirth != null)
+                if (patient.BirthDate != null)
                 {
-                    this.m_lblDateOfBirth.Text = patient.DateOfBirth.Value.ToShortDateString();
+                    this.m_lblDateOfBirth.Text = patient.BirthDate.Value.ToShortDateString();
                 }
             }
         }

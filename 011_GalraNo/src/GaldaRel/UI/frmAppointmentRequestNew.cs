@@ -423,8 +423,8 @@ namespace GalraNo.GaldaRel.UI
             //Make sure the patient POCO is present
             if (patient != null)
             {
-                if (patient.DateOfBirth != null)
-                    m_lblDateOfBirth.Text = patient.DateOfBirth.Value.ToShortDateString();
+                if (patient.BirthDate != null)
+                    m_lblDateOfBirth.Text = patient.BirthDate.Value.ToShortDateString();
             }
         }
 

@@ -391,8 +391,8 @@ namespace GalraNo.GaldaRel.UI
 
             // The patient can be null, and so can a known patient's birth date; both cases leave
             // the label untouched.
-            if (patient != null && patient.DateOfBirth != null)
-                m_lblDateOfBirth.Text = patient.DateOfBirth.Value.ToShortDateString();
+            if (patient != null && patient.BirthDate != null)
+                m_lblDateOfBirth.Text = patient.BirthDate.Value.ToShortDateString();
         }
 
         private void ObjectToFormPatientRequest(GaldaRelAppointmentRequest request)

@@ -716,7 +716,7 @@ namespace GalraNo.GaldaRel.UI
       m_Message.ExtractPersonAuditData( ref ptExternalId, ref ptLocId );
 
       //create a new audit
-      string fwdSourceApp = this.GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM ? Audit.GetSourceApp( Audit.SourceApp.SCHEDULING ) : Audit.GetSourceApp( Audit.SourceApp.CLINICAL );
+      string fwdSourceApp = this.GaldaRelServices.HostApplication == GalraNo.NextMD.NextMDServices.HostApplicationType.EPM ? GalraNo.GaldaRel.Auditing.Audit.GetSourceApp( GalraNo.GaldaRel.Auditing.Audit.SourceApp.SCHEDULING ) : GalraNo.GaldaRel.Auditing.Audit.GetSourceApp( GalraNo.GaldaRel.Auditing.Audit.SourceApp.CLINICAL );
       GalraNo.GaldaRel.Auditing.Audit comAudit = GalraNo.GaldaRel.Auditing.Audit.GetInstance();
       comAudit.MessageForwarded( m_Message.Id, ptExternalId, ptLocId, fwdSourceApp, fwdSourceApp );
       //remove access to attachment button from forwarded messages.

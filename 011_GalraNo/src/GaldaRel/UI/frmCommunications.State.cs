@@ -34,7 +34,7 @@ namespace GalraNo.GaldaRel.UI
         private GaldaRelCommunication m_Message;
         private Modes m_Mode = Modes.Composing;
         private AddToChartType m_AddToChartType;
-        private NGWebPerson m_OriMsgPatient;
+        private GaldaRelPatient m_OriMsgPatient;
         private NGWebPerson m_ProxyPerson;
         private NGWebPerson m_SelectedActiveGaldaRelPatient;
         private DeliveryList m_AllRecipients;

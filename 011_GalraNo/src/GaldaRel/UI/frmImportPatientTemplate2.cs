@@ -262,9 +262,9 @@ namespace GalraNo.GaldaRel.UI
                 m_lblPatientAddress.Text = m_Patient.BuildAddressString();
                 lblAssignmentDate.Text = UtilityFunctions.GetLocalDateTime(m_Assignment.DateAssignedLocalTime).Value.ToString();
                 lblCompletionDate.Text = UtilityFunctions.GetLocalDateTime(m_Assignment.DateCompletedLocalTime).Value.ToString();
-                if (m_Patient.DateOfBirth.HasValue)
+                if (m_Patient.BirthDate.HasValue)
                 {
-                    m_lblPatientDOB.Text = m_Patient.DateOfBirth.Value.ToShortDateString();
+                    m_lblPatientDOB.Text = m_Patient.BirthDate.Value.ToShortDateString();
                 }
 
                 m_ocxNotes.Data = m_Assignment.Notes;
@@ -722,7 +722,7 @@ namespace GalraNo.GaldaRel.UI
                                         encounter.CreatedBy = Session.CurrentUser.Id;
                                         encounter.EmrEnterpriseId = Session.CurrentEnterprise.EMRId;
                                         encounter.EmrPracticeId = Session.CurrentPractice.PracticeId;
-                                        encounter.EncounterDateTime = ServerDateTime.ServerNow;
+                                        encounter.EncounterDateTime = GalraNo.Data.ServerDateTime.ServerNow;
                                         encounter.Id = Guid.NewGuid().ToString();
                                         encounter.Locked = false;
                                         encounter.PersonId = m_Patient.PersonId;

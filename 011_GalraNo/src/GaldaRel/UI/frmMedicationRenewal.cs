@@ -306,10 +306,10 @@ namespace GalraNo.GaldaRel.UI
                     this.m_lblPatientCityStateZip.Text = m_Data.Patient.City + ", " + m_Data.Patient.State + ", " + m_Data.Patient.Zip;
 
                     // A missing date of birth is shown as "(unknown)" rather than left blank.
-                    if (m_Data.Patient.DateOfBirth == null)
+                    if (m_Data.Patient.BirthDate == null)
                         this.m_lblPatientDOB.Text = "(unknown)";
                     else
-                        this.m_lblPatientDOB.Text = m_Data.Patient.DateOfBirth.Value.ToShortDateString();
+                        this.m_lblPatientDOB.Text = m_Data.Patient.BirthDate.Value.ToShortDateString();
 
                     // Phone labels are only written when a number exists. Otherwise they keep the
                     // empty text set in the constructor.

@@ -134,7 +134,7 @@ namespace GalraNo.GaldaRel.UI
         {
             ComponentResourceManager resources = new ComponentResourceManager(typeof(frmProviders));
             this.m_pnlFormFill = new System.Windows.Forms.Panel();
-            this.m_ocxProviders = new GalraNo.GaldaRel.UI.ocxMultiSelectList();
+            this.m_ocxProviders = new GalraNo.NextMD.UI.ocxMultiSelectList();
             this.m_pnlFormTop = new System.Windows.Forms.Panel();
             this.m_lblSubCaption = new System.Windows.Forms.Label();
             this.m_picProvider = new System.Windows.Forms.PictureBox();

@@ -153,7 +153,7 @@ namespace GalraNo.GaldaRel.UI
 
 		private void frmRoutingLists_FormClosing(object sender, FormClosingEventArgs e)
 		{
-			DialogResult			result;
+			UnsavedChangesOptions	result;
 
 			// Only closes started by the user, an MDI parent or an owner form ask about unsaved
 			// changes. Other reasons, such as Windows shutting down, close without prompting.

@@ -1675,7 +1675,7 @@ namespace GalraNo.GaldaRel.UI
         /// appointment since this view only manages appointment
         /// routes...
         /// </summary>
-        void ValidateDataSet(GaldaRelRoutingTree data)
+        void ValidateDataSet(IEnumerable<GaldaRelRoutingNode> data)
         {
             // Walks the whole hierarchy and throws on the first node of another category, before
             // any of the data is used.

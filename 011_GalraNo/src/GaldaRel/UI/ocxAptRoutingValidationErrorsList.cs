@@ -10,8 +10,13 @@ namespace GalraNo.GaldaRel.UI
     /// Lists the appointment routing's validation errors, one line an error (the resource or event it names
     /// and its message); a double click hands the error to SelectExternalItem.
     /// </summary>
-    internal class ocxAptRoutingValidationErrorsList : UserControl
+    internal class ocxAptRoutingValidationErrorsList : UserControl, System.ComponentModel.ISupportInitialize
     {
+        // The designers of the forms that hold the control begin and end its initialization; it has nothing to defer.
+        public void BeginInit() { }
+
+        public void EndInit() { }
+
         private ListView m_lvErrors;
         private ValidationErrorsCollection m_Errors;
 

@@ -229,7 +229,7 @@ namespace GalraNo.GaldaRel.UI
 				if ( m_Tabs.TabPages.Contains( m_tpDocuments ) )
 				{
 					NGWebEntity doc;
-					foreach ( Contracts.IICSImage image in ocxSelectUserDocuments1.ICSImages )
+					foreach ( Documents.IICSImage image in ocxSelectUserDocuments1.ICSImages )
 					{
 						// Each image is cast to NGWebEntity; an image of another type throws
 						// InvalidCastException here.

@@ -52,9 +52,9 @@ namespace GalraNo.GaldaRel.UI
             {
                 command.Do();     
             }
-            else if (command is GalraNo.GaldaRel.Contracts.IUndoableCommand)
+            else if (command is GalraNo.GaldaRel.IUndoableCommand)
             {
-                undoManager.Do((GalraNo.GaldaRel.Contracts.IUndoableCommand)command);        
+                undoManager.Do((GalraNo.GaldaRel.IUndoableCommand)command);        
             }
             else
             {

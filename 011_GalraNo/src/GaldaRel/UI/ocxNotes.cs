@@ -7,8 +7,13 @@ using GalraNo.GaldaRel.Practice;
 namespace GalraNo.GaldaRel.UI
 {
     /// <summary>The notes kept on a portal item, shown one after another as HTML.</summary>
-    public class ocxNotes : UserControl
+    public class ocxNotes : UserControl, System.ComponentModel.ISupportInitialize
     {
+        // The designers of the forms that hold the control begin and end its initialization; it has nothing to defer.
+        public void BeginInit() { }
+
+        public void EndInit() { }
+
         private WebBrowser m_Browser;
 
         public ocxNotes()

@@ -43,13 +43,13 @@ namespace GalraNo.GaldaRel.UI
 		/// <param name="command"></param>
 		private void DoCmd( ICommand command) {
 			// Without an UndoManager service, undoable commands still run but cannot be undone.
-			if (command is GalraNo.GaldaRel.Contracts.IUndoableCommand) {
+			if (command is GalraNo.GaldaRel.IUndoableCommand) {
 				UndoManager mgr = (UndoManager) GetService( typeof( UndoManager));
 				if (mgr == null) {
 					command.Do();
 				}
 				else {
-					mgr.Do( (GalraNo.GaldaRel.Contracts.IUndoableCommand) command);
+					mgr.Do( (GalraNo.GaldaRel.IUndoableCommand) command);
 				}
 			}
 			else command.Do();
@@ -63,7 +63,7 @@ namespace GalraNo.GaldaRel.UI
 				// Comparing first means tabbing through without editing creates no command and no
 				// DataChanged.
 				if (m_txtDescription.Text != m_BrilelixWebSetting.Description) {
-					DoCmd( new Commands.PropertySetCmd( m_BrilelixWebSetting, "Description", m_txtDescription.Text));
+					DoCmd( new GalraNo.NextMD.PropertySetCmd( m_BrilelixWebSetting, "Description", m_txtDescription.Text));
 					OnDataChanged();
 				}
 			}
@@ -72,12 +72,12 @@ namespace GalraNo.GaldaRel.UI
                 // When URL is null, an empty box counts as unchanged.
                 if (m_BrilelixWebSetting.URL == null && !string.IsNullOrEmpty(m_txtUrl.Text))
                 {
-                    DoCmd(new Commands.PropertySetCmd(m_BrilelixWebSetting, "URL", m_txtUrl.Text));
+                    DoCmd(new GalraNo.NextMD.PropertySetCmd(m_BrilelixWebSetting, "URL", m_txtUrl.Text));
                     OnDataChanged();
 				}
                 else if (m_BrilelixWebSetting.URL != null && m_txtUrl.Text != m_BrilelixWebSetting.URL.ToString())
                 {
-                    DoCmd(new Commands.PropertySetCmd(m_BrilelixWebSetting, "URL", m_txtUrl.Text));
+                    DoCmd(new GalraNo.NextMD.PropertySetCmd(m_BrilelixWebSetting, "URL", m_txtUrl.Text));
                     OnDataChanged();
                 }
 			}

@@ -10,10 +10,15 @@ namespace GalraNo.GaldaRel.UI
     /// A list of the practice's routing nodes (users, groups, lists) to pick from: the node types shown are
     /// those Display marks true; the checked (or, single-select, the selected) nodes are SelectedItems.
     /// </summary>
-    public class ocxRoutingTreePicklist : UserControl
+    public class ocxRoutingTreePicklist : UserControl, System.ComponentModel.ISupportInitialize
     {
+        // The designers of the forms that hold the control begin and end its initialization; it has nothing to defer.
+        public void BeginInit() { }
+
+        public void EndInit() { }
+
         private TreeView m_tvNodes;
-        private GaldaRelRoutingTree m_Nodes;
+        private IEnumerable<GaldaRelRoutingNode> m_Nodes;
         private bool m_AllowMultiSelect;
         private Dictionary<GaldaRelRoutingNodeTypes, bool> m_Display = new Dictionary<GaldaRelRoutingNodeTypes, bool>();
 
@@ -46,8 +51,8 @@ namespace GalraNo.GaldaRel.UI
             }
         }
 
-        /// <summary>The nodes offered.</summary>
-        public GaldaRelRoutingTree Nodes
+        /// <summary>The nodes offered (a tree, or the child nodes of one of its nodes).</summary>
+        public IEnumerable<GaldaRelRoutingNode> Nodes
         {
             get { return m_Nodes; }
             set
@@ -56,7 +61,7 @@ namespace GalraNo.GaldaRel.UI
                 m_tvNodes.Nodes.Clear();
                 if (value == null)
                     return;
-                foreach (GaldaRelRoutingTreeNode node in value)
+                foreach (GaldaRelRoutingNode node in value)
                 {
                     bool shown;
                     if (m_Display.TryGetValue(node.NodeType, out shown) && !shown)

@@ -10,7 +10,7 @@ namespace GalraNo.GaldaRel.UI
 	/// Base of the portal's user controls: the session, the control's strings loaded when it loads, and
 	/// a grid's layout (column order, widths, sort) kept per user, screen and control.
 	/// </summary>
-	public class ocxUserControlBase : UserControl, IServiceConsumer, IServiceProvider, ISupportInitialize
+	public partial class ocxUserControlBase : UserControl, IServiceConsumer, IServiceProvider, ISupportInitialize
 	{
 		private IServiceProvider m_ServiceProvider;
 

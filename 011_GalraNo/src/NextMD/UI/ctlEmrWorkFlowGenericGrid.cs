@@ -677,7 +677,7 @@ namespace GalraNo.NextMD.UI
 
                 if (OnSendTask != null)
                 {
-                    OnSendTask((Templates.NextMDTemplateAssignment)dataGridView1.CurrentRow.DataBoundItem);
+                    OnSendTask((NextMDTemplateAssignment)dataGridView1.CurrentRow.DataBoundItem);
                 }
             }
             catch (Exception ex)
@@ -801,7 +801,7 @@ namespace GalraNo.NextMD.UI
         {
             if (OnForwardItem != null && dataGridView1.CurrentRow != null)
             {
-                OnForwardItem((Templates.NextMDTemplateAssignment)dataGridView1.CurrentRow.DataBoundItem);
+                OnForwardItem((NextMDTemplateAssignment)dataGridView1.CurrentRow.DataBoundItem);
             }
         }
 
@@ -813,7 +813,7 @@ namespace GalraNo.NextMD.UI
             {
                 if (dataGridView1.CurrentRow != null)
                 {
-                    var tmp = dataGridView1.CurrentRow.DataBoundItem as Templates.NextMDTemplateAssignment;
+                    var tmp = dataGridView1.CurrentRow.DataBoundItem as NextMDTemplateAssignment;
                     // tmp is null for non-template rows; the resulting exception falls to the
                     // catch, which reports an empty selection.
                     NextMDServices.FireInboxItemSelected(tmp.NXPatientID, tmp);

@@ -107,8 +107,8 @@ namespace GalraNo.GaldaRel.UI
 						dl = new DeliveryList(cdb, m_Message);
 						if (dl.Count > 0)
 						{
-							GalraNo.NextMD.Managers.OnlineProfileManager Opm = new OnlineProfileManager(Session);
-							GalraNo.NextMD.Contracts.NextMDRoutingNode[] profiles =
+							GalraNo.GaldaRel.Managers.OnlineProfileManager Opm = new OnlineProfileManager(Session);
+							GalraNo.GaldaRel.Contracts.GaldaRelRoutingNode[] profiles =
 								Opm.FetchOnlineProfileByUserPractice(this.Session.CurrentUserId, Session.CurrentPractice.Id);
 							if (!dl.Any(m => profiles.Any(x => x.Id.Equals(m.AddressId, StringComparison.InvariantCultureIgnoreCase))))
 							{
@@ -817,7 +817,7 @@ namespace GalraNo.GaldaRel.UI
 				int zenreroAppType = ((session.HostApplicationType == NextMDSessionGlobals.ApplicationType.NGEMR) ? 1
 					: ((session.HostApplicationType == NextMDSessionGlobals.ApplicationType.NGPM) ? 0 : 2));
 				INGCUserAccessToken trx;
-				trx = GalraNo.NextMD.Interop.ComObjects.CreateZENREROUserAccessToken(UtilityFunctions.GetExecutableFolder());
+				trx = GalraNo.GaldaRel.Interop.ComObjects.CreateZENREROUserAccessToken(UtilityFunctions.GetExecutableFolder());
 				string stationId = System.Environment.MachineName;
 				// The station id from the access token is preferred; the machine name is used when
 				// no token or id is available.

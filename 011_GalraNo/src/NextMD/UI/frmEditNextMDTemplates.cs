@@ -1413,7 +1413,7 @@ namespace GalraNo.NextMD.UI
             this.mnuTemplatesUp = new System.Windows.Forms.ToolStripMenuItem();
             this.mnuTemplatesDown = new System.Windows.Forms.ToolStripMenuItem();
             this.splitContainer1 = new System.Windows.Forms.SplitContainer();
-            this.ocxSelectTemplates1 = new GalraNo.NextMD.UI.ocxSelectTemplates();
+            this.ocxSelectTemplates1 = new GalraNo.GaldaRel.UI.ocxSelectTemplates();
             this.tabControl1 = new System.Windows.Forms.TabControl();
             this.tabPage1 = new System.Windows.Forms.TabPage();
             this.chkPopulateDemographicData = new System.Windows.Forms.CheckBox();
@@ -1452,7 +1452,7 @@ namespace GalraNo.NextMD.UI
             this.m_ocxOnlineIdentities = new GalraNo.NextMD.UI.ocxOnlineIdentityList();
             this.tabPage4 = new System.Windows.Forms.TabPage();
             this.lblTemplateUpload = new System.Windows.Forms.Label();
-            this.ocxNothingSelected1 = new GalraNo.NextMD.UI.ocxNothingSelected();
+            this.ocxNothingSelected1 = new GalraNo.GaldaRel.UI.ocxNothingSelected();
             this.btnPublish = new System.Windows.Forms.Button();
             this.m_sYears = new LocalizableString();
             this.m_sWeeks = new LocalizableString();

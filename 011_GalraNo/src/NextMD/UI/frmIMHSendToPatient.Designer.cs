@@ -28,7 +28,7 @@ namespace GalraNo.NextMD.UI
         /// </summary>
         private void InitializeComponent()
         {
-            this.m_ocxIMH = new GalraNo.NextMD.UI.ocxPracticeIMHTreeView();
+            this.m_ocxIMH = new GalraNo.GaldaRel.UI.ocxPracticeIMHTreeView();
             this.m_pnlFormFill = new System.Windows.Forms.Panel();
             this.m_ocxPatientSelector = new GalraNo.NextMD.UI.Custom_Controls.ocxPatientSelector();
             this.m_btnOK = new System.Windows.Forms.Button();

@@ -94,10 +94,10 @@ namespace GalraNo.NextMD.UI
 			this.m_lblPatientAddress.Text = this.m_Patient.AddressLine1.Trim() + " " + this.m_Patient.AddressLine2.Trim();
 			this.m_lblPatientCityStateZip.Text = this.m_Patient.City + ", " + this.m_Patient.State + ", " + this.m_Patient.Zip;
 			// A missing date of birth is shown as "(unknown)" rather than left blank.
-			if (this.m_Patient.DateOfBirth == null)
+			if (this.m_Patient.BirthDate == null)
 				this.m_lblPatientDOB.Text = "(unknown)";
 			else
-				this.m_lblPatientDOB.Text = this.m_Patient.DateOfBirth.Value.ToShortDateString();
+				this.m_lblPatientDOB.Text = this.m_Patient.BirthDate.Value.ToShortDateString();
 			// A blank phone keeps the empty label set in the constructor.
 			if (!string.IsNullOrEmpty(this.m_Patient.HomePhone))
 			{
@@ -488,7 +488,7 @@ namespace GalraNo.NextMD.UI
 			this.panel2 = new System.Windows.Forms.Panel();
 			this.m_richTextEditor = new RichTextEditor();
 			this.m_txtReply = new System.Windows.Forms.TextBox();
-			this.contextMenuDefaultResponses1 = new GalraNo.NextMD.UI.ContextMenuDefaultResponses();
+			this.contextMenuDefaultResponses1 = new GalraNo.GaldaRel.UI.ContextMenuDefaultResponses();
 			this.m_lblReplyCaption = new System.Windows.Forms.Label();
 			this.m_btnCancel = new System.Windows.Forms.Button();
 			this.m_btnSend = new System.Windows.Forms.Button();
@@ -620,7 +620,7 @@ namespace GalraNo.NextMD.UI
 			this.m_richTextEditor.AutoAddNewLine = false;
 			this.m_richTextEditor.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
 			this.m_richTextEditor.CurrentCategory = GalraNo.GaldaRel.Practice.DefaultResponseCategory.Messages;
-			this.m_richTextEditor.InitialDockingState = GalraNo.NextMD.UI.RichTextEditor.DockedLocation.enFloatLeft;
+			this.m_richTextEditor.InitialDockingState = GalraNo.GaldaRel.UI.RichTextEditor.DockedLocation.enFloatLeft;
 			this.m_richTextEditor.Location = new System.Drawing.Point(0, 18);
 			this.m_richTextEditor.Margin = new System.Windows.Forms.Padding(4);
 			this.m_richTextEditor.MaxLength = 214748364;

@@ -400,7 +400,7 @@ namespace GalraNo.NextMD.UI
                 }
 
                 task.Subject = RemoveRestriction(m_txtSubject.Text, this.TaskSubject);
-                task.Priority = ((ComboBoxItem)m_cboPriority.SelectedItem).ID;
+                task.Priority = (GalraNo.GaldaRel.Practice.WorkflowTaskPriorities)((ComboBoxItem)m_cboPriority.SelectedItem).ID;
 
                 if (m_MultiplePatientsMode == false)
                 {

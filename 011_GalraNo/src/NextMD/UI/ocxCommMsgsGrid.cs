@@ -1211,7 +1211,7 @@ namespace GalraNo.NextMD.UI
 								{
 									// write the folder delete activity to Audit
 									// For DeliverToDAL update the Audit
-                                    string sourceApp = Session.HostApplicationType == NextMDSessionGlobals.ApplicationType.DeliverToDAL ? Audit.GetSourceApp(Audit.SourceApp.DAL) : Audit.GetSourceApp(Audit.SourceApp.DRAL);
+                                    string sourceApp = Session.HostApplicationType == NextMDSessionGlobals.ApplicationType.DeliverToDAL ? GalraNo.GaldaRel.Auditing.Audit.GetSourceApp(GalraNo.GaldaRel.Auditing.Audit.SourceApp.DAL) : GalraNo.GaldaRel.Auditing.Audit.GetSourceApp(GalraNo.GaldaRel.Auditing.Audit.SourceApp.DRAL);
                                     gridItem.ExtractPersonAuditData(ref userNameDigest, ref applicationObjectType);
 
                                     // If sender, flag the message itself; otherwise flag the recipient's delivery record.

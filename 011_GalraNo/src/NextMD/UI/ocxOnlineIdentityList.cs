@@ -10,8 +10,13 @@ namespace GalraNo.NextMD.UI
     /// A list of the practice's online identities: one line an identity by name; a selection raises
     /// ItemSelect and a double click ItemDoubleClick.
     /// </summary>
-    public class ocxOnlineIdentityList : UserControl
+    public class ocxOnlineIdentityList : UserControl, System.ComponentModel.ISupportInitialize
     {
+        // The designers of the forms that hold the control begin and end its initialization; it has nothing to defer.
+        public void BeginInit() { }
+
+        public void EndInit() { }
+
         private ListBox m_lstIdentities;
         private OnlineIdentitiesCollection m_Items;
 

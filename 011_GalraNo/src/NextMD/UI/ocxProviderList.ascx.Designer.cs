@@ -42,8 +42,8 @@ namespace GalraNo.NextMD.UI
 			this.m_btnSearch = new System.Windows.Forms.Button();
 			this.m_txtSearchString = new System.Windows.Forms.TextBox();
 			this.m_lblSearch = new System.Windows.Forms.Label();
-			this.m_Config = new GalraNo.NextMD.UI.NextMDConfig();
-			this.m_ListViewPersist = new GalraNo.NextMD.UI.ListViewPersistenceManager();
+			this.m_Config = new GalraNo.GaldaRel.UI.GaldaRelConfig();
+			this.m_ListViewPersist = new GalraNo.GaldaRel.UI.ListViewPersistenceManager();
 			this.m_chkShowRenderingOnly = new System.Windows.Forms.CheckBox();
 			((System.ComponentModel.ISupportInitialize)(this.m_DataLoader)).BeginInit();
 			this.m_pnlBottom.SuspendLayout();

@@ -147,8 +147,8 @@ namespace GalraNo.NextMD.UI
 			// loads data.
 			m_txtSearchString.KeyPress += new KeyPressEventHandler(m_txtSearchString_KeyPress);
 
-			m_DataLoader.FetchData += new GalraNo.UI.FetchDataEventHandler(m_DataLoader_FetchData);
-			m_DataLoader.PopulateControls += new GalraNo.UI.PopulateControlsEventHandler(m_DataLoader_PopulateControls);
+			m_DataLoader.FetchData += new GalraNo.GaldaRel.UI.FetchDataEventHandler(m_DataLoader_FetchData);
+			m_DataLoader.PopulateControls += new GalraNo.GaldaRel.UI.PopulateControlsEventHandler(m_DataLoader_PopulateControls);
 			// Set before the CheckedChanged handler is attached, so the initial check does not
 			// start a search.
 			m_chkShowRenderingOnly.Checked = true;

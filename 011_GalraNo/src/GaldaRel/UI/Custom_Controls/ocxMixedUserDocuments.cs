@@ -561,7 +561,7 @@ namespace GalraNo.GaldaRel.UI.Custom_Controls
                             iType = ImageIndexes.enDoc;
                         else if (doc is Documents.EMRImage)
                             iType = ImageIndexes.enEMRImg;
-                        else if (doc is Practice.PatientEMail)
+                        else if (doc is Documents.PatientEMail)
                             iType = ImageIndexes.enEMail;
                         else if (doc is Documents.PatientEducation)
                             iType = ImageIndexes.enPatientEducation;

@@ -11,8 +11,13 @@ namespace GalraNo.GaldaRel.UI.Custom_Controls
     /// Picks one or more enrolled patients: the ids picked (SelectedPersonIds) are listed by name; the
     /// Select button adds the id typed beside it, and SelectionChange tells of each change.
     /// </summary>
-    public class ocxPatientSelector : UserControl
+    public class ocxPatientSelector : UserControl, System.ComponentModel.ISupportInitialize
     {
+        // The designers of the forms that hold the control begin and end its initialization; it has nothing to defer.
+        public void BeginInit() { }
+
+        public void EndInit() { }
+
         private List<string> m_SelectedPersonIds = new List<string>();
         private ListBox m_lstPatients;
         private TextBox m_txtPersonId;

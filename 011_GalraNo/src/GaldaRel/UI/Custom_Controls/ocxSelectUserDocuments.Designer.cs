@@ -31,7 +31,7 @@ namespace GalraNo.GaldaRel.UI.Custom_Controls
             this.components = new System.ComponentModel.Container();
             this.treeView1 = new System.Windows.Forms.TreeView();
             this.imageList1 = new System.Windows.Forms.ImageList(this.components);
-            this.ocxNothingSelected1 = new GalraNo.GaldaRel.UI.Custom_Controls.ocxNothingSelected();
+            this.ocxNothingSelected1 = new GalraNo.GaldaRel.UI.ocxNothingSelected();
             ((System.ComponentModel.ISupportInitialize)(this.ocxNothingSelected1)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this)).BeginInit();
             this.SuspendLayout();

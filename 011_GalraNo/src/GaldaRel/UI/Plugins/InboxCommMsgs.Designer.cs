@@ -30,7 +30,7 @@ namespace GalraNo.GaldaRel.UI.Plugins
         {
             this.components = new System.ComponentModel.Container();
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(InboxCommMsgs));
-            this.m_ocxMsgs = new GalraNo.GaldaRel.UI.Plugins.ocxCommMsgsGrid();
+            this.m_ocxMsgs = new GalraNo.NextMD.UI.ocxCommMsgsGrid();
             this.m_mnuGridExtensions = new System.Windows.Forms.ContextMenuStrip(this.components);
             this.m_mnuSeparator = new System.Windows.Forms.ToolStripSeparator();
             this.m_mnuRefreshNow = new System.Windows.Forms.ToolStripMenuItem();

@@ -37,7 +37,7 @@ namespace GalraNo.GaldaRel.UI.Plugins
 				m_ocxMsgs.ItemDoubleClick += new CommMsgsGridItemsEventHandler(m_ocxMsgs_ItemDoubleClick);
 				m_ocxMsgs.AfterItemsDeleted += new EventHandler(m_ocxMsgs_AfterItemsDeleted);
 				m_ocxMsgs.ComposeNew += new EventHandler(m_ocxMsgs_ComposeNew);
-				m_ocxMsgs.OnDataRefresh += new InboxPluginBaseRefreshEvent(m_ocxMsgs_OnDataRefresh);
+				m_ocxMsgs.OnDataRefresh += new GalraNo.NextMD.UI.Plugins.InboxPluginBaseRefreshEvent(m_ocxMsgs_OnDataRefresh);
 				m_ocxMsgs.Reply += new CommMsgsGridItemsEventHandler(m_ocxMsgs_Reply);				
 				m_ocxMsgs.ComposeNewWithPatient += new EventHandler(m_ocxMsgs_ComposeNewWithPatient);
 

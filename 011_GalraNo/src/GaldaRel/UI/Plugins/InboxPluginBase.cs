@@ -13,7 +13,7 @@ namespace GalraNo.GaldaRel.UI.Plugins
     /// and hands it the portal services; the page gets the session and the host's services through
     /// its service provider.
     /// </summary>
-    public class InboxPluginBase : UserControl, IServiceConsumer, IServiceProvider
+    public class InboxPluginBase : UserControl, IServiceConsumer, IServiceProvider, INextMDFactory
     {
         private IServiceProvider m_ServiceProvider;
         private GaldaRelServices m_Services;
@@ -86,6 +86,23 @@ namespace GalraNo.GaldaRel.UI.Plugins
                 }
             }
             return false;
+        }
+
+        /// <summary>An object made by the host's factory (the service provider's), with the services it consumes.</summary>
+        protected T CreateInstance<T>()
+        {
+            return ((INextMDFactory)GetService(typeof(INextMDFactory))).CreateInstance<T>();
+        }
+
+        T INextMDFactory.CreateInstance<T>()
+        {
+            return CreateInstance<T>();
+        }
+
+        /// <summary>Shows a form as the portal services show forms in the host.</summary>
+        protected void ShowForm(Form form)
+        {
+            GaldaRelServices.ShowForm(form);
         }
 
         /// <summary>

@@ -476,13 +476,13 @@ namespace GalraNo.NextMD.UI.Plugins
                             // value leaves AssignedToType unchanged.
                             switch (forward.SelectedPrincipalType)
                             {
-                                case Practice.EmrPrincipalTypes.Employee:
+                                case GalraNo.GaldaRel.Practice.EmrPrincipalTypes.Employee:
                                     selectedItem.AssignedToType = EmrPrincipalTypes.Employee;
                                     break;
-                                case Practice.EmrPrincipalTypes.Location:
+                                case GalraNo.GaldaRel.Practice.EmrPrincipalTypes.Location:
                                     selectedItem.AssignedToType = EmrPrincipalTypes.Location;
                                     break;
-                                case Practice.EmrPrincipalTypes.SelectedGroup:
+                                case GalraNo.GaldaRel.Practice.EmrPrincipalTypes.SelectedGroup:
                                     selectedItem.AssignedToType = EmrPrincipalTypes.SelectedGroup;
                                     break;
                             }

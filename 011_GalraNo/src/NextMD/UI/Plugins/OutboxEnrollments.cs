@@ -107,7 +107,7 @@ namespace GalraNo.NextMD.UI.Plugins
 
             m_ocxEnrollmentRequestGrid.OnDataRefresh += m_ocxEnrollmentRequestGrid_OnDataRefresh;
             // Opening an item hands it to NextMDServices and then reloads the grid.
-            m_ocxEnrollmentRequestGrid.OnItemOpened += new GalraNo.NextMD.Models.OpenSelected(m_ocxEnrollmentRequestGrid_OnItemOpened);
+            m_ocxEnrollmentRequestGrid.OnItemOpened += new GalraNo.GaldaRel.Models.OpenSelected(m_ocxEnrollmentRequestGrid_OnItemOpened);
             m_mnuShowPendingItems.CheckedChanged += ShowItems_CheckedChanged;
             m_mnuShowAcceptedItems.CheckedChanged += ShowItems_CheckedChanged;
             m_mnuShowRejectedItems.CheckedChanged += ShowItems_CheckedChanged;

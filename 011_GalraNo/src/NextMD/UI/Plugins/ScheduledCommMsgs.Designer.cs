@@ -29,7 +29,7 @@ namespace GalraNo.NextMD.UI.Plugins
         private void InitializeComponent()
         {
             components = new System.ComponentModel.Container();
-            this.m_ocxScheduledMsgs = new GalraNo.NextMD.UI.Plugins.ocxCommMsgsGrid();
+            this.m_ocxScheduledMsgs = new GalraNo.NextMD.UI.ocxCommMsgsGrid();
             this.m_mnuRefresh = new System.Windows.Forms.ToolStripMenuItem();
             this.m_sNotNextMDPatient = new GalraNo.GaldaRel.UI.LocalizableString();
             this.m_mnuGridExtensions = new System.Windows.Forms.ContextMenuStrip(this.components);

@@ -40,7 +40,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
 		private void InitializeComponent()
 		{
 			this.components = new System.ComponentModel.Container();
-			this.m_ocxMedRenewalArchiveGrid = new GalraNo.GaldaRel.UI.Plugins.EMR.MedRenewalRequestGrid();
+			this.m_ocxMedRenewalArchiveGrid = new GalraNo.GaldaRel.UI.MedRenewalRequestGrid();
 			this.m_Menu = new System.Windows.Forms.ContextMenuStrip(this.components);
 			this.m_mnuOpen = new System.Windows.Forms.ToolStripMenuItem();
 			this.m_mnuRefresh = new System.Windows.Forms.ToolStripMenuItem();

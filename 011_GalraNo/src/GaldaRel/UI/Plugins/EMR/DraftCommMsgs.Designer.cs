@@ -37,7 +37,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            this.m_ocxCommMsgsGrid = new GalraNo.GaldaRel.UI.Plugins.EMR.ocxCommMsgsGrid();
+            this.m_ocxCommMsgsGrid = new GalraNo.NextMD.UI.ocxCommMsgsGrid();
             this.m_mnuGridExtensions = new System.Windows.Forms.ContextMenuStrip(this.components);
             this.m_mnuRefresh = new System.Windows.Forms.ToolStripMenuItem();
             this.deleteDraftToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();

@@ -29,7 +29,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                 m_ocxCommMsgsGrid.ComposeNewWithPatient += m_ocxCommMsgsGrid_ComposeNewWithPatient;
                 m_ocxCommMsgsGrid.ExtendContextMenu += m_ocxCommMsgsGrid_ExtendContextMenu;
                 m_ocxCommMsgsGrid.ItemDoubleClick += m_ocxCommMsgsGrid_ItemDoubleClick;
-                m_ocxCommMsgsGrid.OnDataRefresh += new InboxPluginBaseRefreshEvent(m_ocxCommMsgsGrid_OnDataRefresh);
+                m_ocxCommMsgsGrid.OnDataRefresh += new GalraNo.NextMD.UI.Plugins.InboxPluginBaseRefreshEvent(m_ocxCommMsgsGrid_OnDataRefresh);
                 // These subscriptions keep the list in step with drafts saved or sent elsewhere in
                 // the client.
                 GaldaRelEvents.MailMessageDraftSaved.Subscribe(MailMessageDraftSaved);

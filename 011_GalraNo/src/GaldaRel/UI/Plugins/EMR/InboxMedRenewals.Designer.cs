@@ -30,7 +30,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
 		{
 			this.components = new System.ComponentModel.Container();
 			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(InboxMedRenewals));
-			this.medRenewalRequestGrid1 = new GalraNo.GaldaRel.UI.Plugins.EMR.MedRenewalRequestGrid();
+			this.medRenewalRequestGrid1 = new GalraNo.GaldaRel.UI.MedRenewalRequestGrid();
 			this.m_Menu = new System.Windows.Forms.ContextMenuStrip(this.components);
 			this.m_mnuOpen = new System.Windows.Forms.ToolStripMenuItem();
 			this.m_mnuRefresh = new System.Windows.Forms.ToolStripMenuItem();
@@ -39,7 +39,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
 			this.m_mnuAddToNewEncounter = new System.Windows.Forms.ToolStripMenuItem();
 			this.m_mnuAddToExistingEncounter = new System.Windows.Forms.ToolStripMenuItem();
 			this.m_mnuAddToEncounter = new System.Windows.Forms.ToolStripMenuItem();
-			this.m_mnuAddToChart = new GalraNo.GaldaRel.UI.ctlEncoulterContextMenu();
+			this.m_mnuAddToChart = new GalraNo.NextMD.UI.Plugins.EMR.ctlEncoulterContextMenu();
 			this.m_mnuSendTaskTo = new System.Windows.Forms.ToolStripMenuItem();
 			this.toolStripMenuItem1 = new System.Windows.Forms.ToolStripSeparator();
 			this.m_mnuShowReadItems = new System.Windows.Forms.ToolStripMenuItem();

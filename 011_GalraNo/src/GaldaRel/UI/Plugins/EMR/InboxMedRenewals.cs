@@ -133,7 +133,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                     Int32 userId;
                     // A CurrentUserId that is not numeric stores grid settings under -1. Save and
                     // recall must use the same fallback so the layout round-trips.
-                    if (Int32.TryParse(GalraNo.GaldaRel.UI.Session.CurrentUserId, out userId))
+                    if (Int32.TryParse(Session.CurrentUserId, out userId))
                         medRenewalRequestGrid1.RecallGridSettings(userId);
                     else
                         medRenewalRequestGrid1.RecallGridSettings(-1);
@@ -159,7 +159,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                 if (DesignMode)
                     return;
                 Int32 userId;
-                if (Int32.TryParse(GalraNo.GaldaRel.UI.Session.CurrentUserId, out userId))
+                if (Int32.TryParse(Session.CurrentUserId, out userId))
                     medRenewalRequestGrid1.SaveGridSettings(userId);
                 else
                     medRenewalRequestGrid1.SaveGridSettings(-1);
@@ -194,7 +194,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
 				if (DesignMode)
 					return;
                 Int32 userId;
-                if (Int32.TryParse(GalraNo.GaldaRel.UI.Session.CurrentUserId, out userId))
+                if (Int32.TryParse(Session.CurrentUserId, out userId))
                   medRenewalRequestGrid1.SaveGridSettings(userId);
                 else
                   medRenewalRequestGrid1.SaveGridSettings(-1);

@@ -503,7 +503,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
             this.m_ocxApptResponseGrid.Name = "m_ocxApptResponseGrid";
             this.m_ocxApptResponseGrid.Size = new System.Drawing.Size(456, 300);
             this.m_ocxApptResponseGrid.TabIndex = 0;
-            this.m_ocxApptResponseGrid.ItemsDoubleClick += new GalraNo.GaldaRel.UI.Plugins.EMR.ApptResponseGridEventHandler(this.m_ocxApptResponseGrid_ItemsDoubleClick);
+            this.m_ocxApptResponseGrid.ItemsDoubleClick += new GalraNo.GaldaRel.UI.ApptResponseGridEventHandler(this.m_ocxApptResponseGrid_ItemsDoubleClick);
             // 
             // m_Menu
             // 

@@ -491,7 +491,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
             this.m_ocxCommMsgsGrid.TabIndex = 0;
             this.m_ocxCommMsgsGrid.UnreadItemsFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.m_ocxCommMsgsGrid.AfterItemsDeleted += new System.EventHandler(this.m_ocxCommMsgsGrid_AfterItemsDeleted);
-            this.m_ocxCommMsgsGrid.ItemDoubleClick += new GalraNo.GaldaRel.UI.Plugins.EMR.CommMsgsGridItemsEventHandler(this.m_ocxCommMsgsGrid_ItemDoubleClick);
+            this.m_ocxCommMsgsGrid.ItemDoubleClick += new GalraNo.GaldaRel.UI.CommMsgsGridItemsEventHandler(this.m_ocxCommMsgsGrid_ItemDoubleClick);
             // 
             // OutboxCommMsgs
             //

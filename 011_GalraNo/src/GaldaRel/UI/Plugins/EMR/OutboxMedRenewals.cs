@@ -391,7 +391,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
         {
             this.components = new System.ComponentModel.Container();
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(OutboxMedRenewals));
-            this.m_ocxMedRenewalRequestGrid = new GalraNo.GaldaRel.UI.Plugins.EMR.MedRenewalRequestGrid();
+            this.m_ocxMedRenewalRequestGrid = new GalraNo.GaldaRel.UI.MedRenewalRequestGrid();
             this.m_Menu = new System.Windows.Forms.ContextMenuStrip(this.components);
             this.m_mnuOpen = new System.Windows.Forms.ToolStripMenuItem();
             this.m_mnuRefresh = new System.Windows.Forms.ToolStripMenuItem();
@@ -428,7 +428,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
             this.m_ocxMedRenewalRequestGrid.Size = new System.Drawing.Size(472, 253);
             this.m_ocxMedRenewalRequestGrid.TabIndex = 0;
             this.m_ocxMedRenewalRequestGrid.UnreadFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
-            this.m_ocxMedRenewalRequestGrid.ItemsDoubleClick += new GalraNo.GaldaRel.UI.Plugins.EMR.MedRenewalRequestGrid.ItemEventHandler(this.m_ocxMedRenewalRequestGrid_ItemsDoubleClick);
+            this.m_ocxMedRenewalRequestGrid.ItemsDoubleClick += new GalraNo.GaldaRel.UI.MedRenewalRequestGrid.ItemEventHandler(this.m_ocxMedRenewalRequestGrid_ItemsDoubleClick);
             // 
             // m_Menu
             // 

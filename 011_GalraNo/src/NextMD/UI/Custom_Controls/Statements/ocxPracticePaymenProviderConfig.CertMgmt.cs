@@ -161,7 +161,7 @@ namespace GalraNo.NextMD.UI.Custom_Controls.Statements
         {
             try
             {
-                using (var form = this.NextMDServices.CreateInstance<frmCertificates>())
+                using (var form = ((INextMDFactory)this.NextMDServices).CreateInstance<frmCertificates>())
                 {
                     if (form != null)
                         WinFormsUtility.ShowFormModal(form);

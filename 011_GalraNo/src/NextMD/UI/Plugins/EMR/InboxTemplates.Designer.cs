@@ -29,7 +29,7 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
         private void InitializeComponent()
         {
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(InboxTemplates));
-            this.ctlEmrWorkFlowGenericGrid1 = new GalraNo.NextMD.UI.Plugins.EMR.ctlEmrWorkFlowGenericGrid();
+            this.ctlEmrWorkFlowGenericGrid1 = new GalraNo.NextMD.UI.ctlEmrWorkFlowGenericGrid();
             ((System.ComponentModel.ISupportInitialize)(this.ctlEmrWorkFlowGenericGrid1)).BeginInit();
             this.SuspendLayout();
             // 

@@ -182,9 +182,9 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 							else if (ngObj is NextMDAppointmentRequest)
 							{
 								NextMDAppointmentResponseCollection responses = new NextMDAppointmentResponseCollection(cdb, ngObj.Id);
-								GalraNo.NextMD.Practice.PatientChartManager chartManager = new GalraNo.NextMD.Practice.PatientChartManager(cdb);
+								PatientChartManager chartManager = new PatientChartManager(cdb);
 
-								chartManager.ChartApptResponse(cdb, (ngObj as NextMDAppointmentRequest), responses, GalraNo.NextMD.Practice.AddToChartType.NewEncounterLocked, string.Empty);
+								chartManager.ChartApptResponse(cdb, (ngObj as NextMDAppointmentRequest), responses, AddToChartType.NewEncounterLocked, string.Empty);
 							}
 						}
 
@@ -353,7 +353,7 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 							else if( ngObj is NextMDAppointmentRequest )
 							{
 								NextMDAppointmentRequest request = ngObj as NextMDAppointmentRequest;
-								GalraNo.NextMD.Practice.PatientChart.AddApptRequestToNewEncounter(cdb,m_CurrentUser, m_CurrentEnterpriseEmrId, request, m_CurrentEmrProviderId, m_CurrentEmrLocationId, isLocked);
+								PatientChart.AddApptRequestToNewEncounter(cdb,m_CurrentUser, m_CurrentEnterpriseEmrId, request, m_CurrentEmrProviderId, m_CurrentEmrLocationId, isLocked);
 							}
 							else if( ngObj is GalraNo.GaldaRel.Medications.MedicationRenewalTransaction )
 							{
@@ -361,7 +361,7 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 								// The renewal needs the practice id set before it is charted, so
 								// CurrentPracticeEmrId must be assigned before the menu is used.
 								transaction.PracticeId = m_CurrentPracticeEmrId;
-								GalraNo.NextMD.Practice.PatientChart.AddMedRenewalToNewEncounter(cdb,m_CurrentUser, m_CurrentEnterpriseEmrId, transaction, m_CurrentEmrProviderId, m_CurrentEmrLocationId, isLocked);
+								PatientChart.AddMedRenewalToNewEncounter(cdb,m_CurrentUser, m_CurrentEnterpriseEmrId, transaction, m_CurrentEmrProviderId, m_CurrentEmrLocationId, isLocked);
 							}
 						}
 
@@ -564,13 +564,13 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 						else if (m_Objects[0] is NextMDAppointmentRequest)
 						{
 							NextMDAppointmentRequest request = m_Objects[0] as NextMDAppointmentRequest;
-							GalraNo.NextMD.Practice.PatientChart.AddApptRequest(cdb, m_CurrentUser, encounter.Id, m_CurrentEnterpriseEmrId, request );
+							PatientChart.AddApptRequest(cdb, m_CurrentUser, encounter.Id, m_CurrentEnterpriseEmrId, request );
 						}
 						else if (m_Objects[0] is GalraNo.GaldaRel.Medications.MedicationRenewalTransaction)
 						{
 							GalraNo.GaldaRel.Medications.MedicationRenewalTransaction transaction = m_Objects[0] as GalraNo.GaldaRel.Medications.MedicationRenewalTransaction;
 							transaction.PracticeId = m_CurrentPracticeEmrId;
-							GalraNo.NextMD.Practice.PatientChart.AddMedRenewal(cdb, m_CurrentUser, encounter.Id, m_CurrentEnterpriseEmrId, transaction);
+							PatientChart.AddMedRenewal(cdb, m_CurrentUser, encounter.Id, m_CurrentEnterpriseEmrId, transaction);
 						}
 
 						// Reached only when no exception was thrown. Otherwise the transaction is
