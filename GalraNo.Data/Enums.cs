@@ -40,6 +40,13 @@ namespace GalraNo.Data
         Pessimistic = 2, PESSIMISTIC = Pessimistic,
         Current = LastCallWins,
         Update = LastCallWins,
-        ReadOnly = 3
+        ReadOnly = 3,
+        // New names (146 QueueManager uses them; no source gives their values): "Enabled" is taken
+        // as concurrency checking on (Optimistic), "Busy" as rows held while in use (Pessimistic).
+        Enabled = Optimistic,
+        Busy = Pessimistic,
+        // New names as well: no checking (None) and no transaction (NonTransactional) write as LastCallWins.
+        None = LastCallWins,
+        NonTransactional = LastCallWins
     }
 }

@@ -59,6 +59,12 @@ namespace GalraNo.Hie.Core
             }
         }
 
+        /// <summary>Reads a T from a stream (an embedded resource, say); the stream is left open.</summary>
+        public static T Deserialize<T>(Stream stream)
+        {
+            return (T) new XmlSerializer(typeof(T)).Deserialize(stream);
+        }
+
         public static T Deserialize<T>(string xml)
         {
             using (var reader = new StringReader(xml))

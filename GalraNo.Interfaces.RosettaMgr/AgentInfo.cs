@@ -49,6 +49,17 @@ namespace GalraNo.Interfaces.Common
             ProcessingType = processingType;
         }
 
+        /// <summary>An agent built from its stored options (the holding tank's reprocessing, 146).</summary>
+        public AgentInfo(string name, string agentType, AgentOptions options, string dsn, string userId, string password,
+                         AgentBehaviorInfo.DirectionEnum direction, AgentBehaviorInfo.DTLFormatEnum dtlFormat,
+                         AgentBehaviorInfo.ProcessingTypeEnum processingType)
+            : this(name, agentType, options, dsn, userId, password, null)
+        {
+            Direction = direction;
+            DTLFormat = dtlFormat;
+            ProcessingType = processingType;
+        }
+
         public GalraNo.Core.Configuration.IConfiguration Configuration { get; private set; }
         public AgentBehaviorInfo.DirectionEnum Direction { get; private set; }
         public AgentBehaviorInfo.DTLFormatEnum DTLFormat { get; private set; }

@@ -145,6 +145,25 @@ namespace GalraNo.Interfaces.RosettaMgr
         /// <summary>The release of the agents file format this library writes.</summary>
         public const string CurrentVersion = "5.8.2";
 
+        /// <summary>
+        /// The server behind a DSN. A connection-string DSN ("Server=...;Database=...") gives its server; a
+        /// bare ODBC name has no registry to read here, so it is taken as the server's name.
+        /// </summary>
+        public static string GetDatabaseServer(string dsn)
+        {
+            if (dsn != null && dsn.IndexOf('=') >= 0)
+                return new ConfigManager.DatabaseInfo(dsn).Server;
+            return dsn ?? string.Empty;
+        }
+
+        /// <summary>The database behind a DSN: a connection-string DSN's Database; empty for a bare ODBC name.</summary>
+        public static string GetDatabase(string dsn)
+        {
+            if (dsn != null && dsn.IndexOf('=') >= 0)
+                return new ConfigManager.DatabaseInfo(dsn).DatabaseName;
+            return string.Empty;
+        }
+
         /// <summary>The message followed by the exception's messages, innermost last.</summary>
         public static string GetExceptionMessage(string message, Exception ex)
         {

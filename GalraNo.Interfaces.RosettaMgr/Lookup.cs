@@ -17,6 +17,16 @@ namespace GalraNo.Interfaces.Common
             this.agentInfo = agentInfo;
         }
 
+        /// <summary>Whether the agent's database has a table of that name (case ignored).</summary>
+        public bool DoesTableExists(string tableName)
+        {
+            using (DatabaseClient db = agentInfo.CreateDBClient())
+            {
+                return db.ExecuteScalar("SELECT COUNT(*) FROM information_schema.tables WHERE LOWER(table_name) = LOWER(@tableName)",
+                    new SmartParam("@tableName", tableName)) > 0;
+            }
+        }
+
         /// <summary>The enterprise the practice belongs to; empty when the practice is unknown.</summary>
         public string GetEnterpriseID(string practiceId)
         {

@@ -363,6 +363,11 @@ Public Enum LookupSearchStatus
 	' data (no source numbers it: a new value).
 	ctStatus_Selected = lssSelected
 	NeedPersonClerical = 20101
+	' The Rosetta holding tank's patient match (146): a lookup that ended on a patient, one that created a
+	' person, and one closed without a pick.
+	Completed = ngLookupStatusFoundPatient
+	Created = ngLookupStatusNewPerson
+	Cancelled = ngLookupStatusCancelled
 End Enum
 
 ''' <summary>
@@ -518,6 +523,8 @@ Public Enum SourceApplication
     eSignificantEvents = 10003
     ngnspire = 10004
     DESKTOP = 10005
+	' The Rosetta holding tank's name (146) for the clinical source it opens the person lookup from.
+	ClinicalLegacy = ngSourceEMR
 End Enum
 
 ''' <summary>

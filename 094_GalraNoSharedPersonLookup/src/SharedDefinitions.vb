@@ -116,6 +116,8 @@ Public Enum SearchMode
     ' their modes, so new values.
     ctSearchExact = 20101
     LookupModeUpdate = 20102
+    ' The Rosetta holding tank's name (146) for the patient search.
+    Patient = ngSearchPatients
 End Enum
 Public Enum ViewByDefaultValues
     ngViewByUndefined
@@ -138,6 +140,8 @@ Public Enum ViewByDefaultValues
     ngViewByEnteredByProvider
     ngViewByAccount
     ngViewByNotEnrolled
+    ' The Rosetta holding tank (146) lists by patient number; no member above stands for it, so a new value.
+    PatientNbr = 14601
 End Enum
 Public Enum EmployerSearchMode
     ngEmployerSearchUndefined

@@ -80,6 +80,8 @@ Partial Public Class ZENREROUserAccessToken
         VALIDATION_FAILED = 0
         VALIDATION_SUCCESSFUL = 1
         LICENSE_ERROR = 2
+        ' The Rosetta holding tank's name (146) for a successful validation.
+        User_Validation_OK = VALIDATION_SUCCESSFUL
     End Enum
 
 #End Region

@@ -219,6 +219,9 @@ Public Enum Product
     pPTEVB = 200014
     ' Another version's names (010 ReportDesigner): no product above stands for it; a new value.
     MaintenanceUtilities = 10001
+    ' The Rosetta holding tank (146) signs on as the meaningful-use stage 2 product; no source numbers it,
+    ' so a new value.
+    MU2 = 14601
 End Enum
 
 Public Enum LimitType

@@ -210,69 +210,69 @@ namespace GalraNo.Interfaces.QueueManager
 
         private void MatchPerson()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchPerson() started.");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchPerson() started.");
             this.MainApp.MatchPerson();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchPerson() exited.");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchPerson() exited.");
         }
 
         private void MatchProvider()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchProvider called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchProvider called");
             this.MainApp.MatchProvider();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchProvider exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchProvider exited");
         }
 
         private void MatchLocation()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLocation called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLocation called");
             this.MainApp.MatchLocation();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLocation exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLocation exited");
         }
 
         private void MatchAllergy(string indexToChange)
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchAllergy(" + indexToChange + ") called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchAllergy(" + indexToChange + ") called");
             // Convert.ToInt32 throws FormatException for non-numeric text and returns 0 for a null
             // string, so the Id must hold a plain integer.
             this.MainApp.MatchAllergy(System.Convert.ToInt32(indexToChange));
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchAllergy(" + indexToChange + ") exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchAllergy(" + indexToChange + ") exited");
         }
 
         private void MatchCategory()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchCategory called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchCategory called");
             this.MainApp.MatchCategories();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchCategory exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchCategory exited");
         }
 
         private void MatchMedication(string index)
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchMedication called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchMedication called");
             this.MainApp.MatchMedication(System.Convert.ToInt32(index));
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchMedication exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchMedication exited");
         }
 
         private void MatchLabOrder(string orderIndex)
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabOrder called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabOrder called");
             this.MainApp.MatchLabOrder(System.Convert.ToInt32(orderIndex));
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabOrder exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabOrder exited");
         }
 
         private void MatchLabProvider(string labIndex)
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabProvider called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabProvider called");
             this.MainApp.MatchLabProvider(System.Convert.ToInt32(labIndex));
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabProvider exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabProvider exited");
         }
 
         private void MatchLabTest(string labOrderNum, string labIndex, string panelIndex)
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabTest called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabTest called");
             // The lab order number is passed through as text, while the lab and panel indexes are
             // parsed to int. For example, Id "2" and Id2 "0" become 2 and 0.
             this.MainApp.MatchLabTest(labOrderNum, System.Convert.ToInt32(labIndex), System.Convert.ToInt32(panelIndex));
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabTest exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MatchLabTest exited");
         }
 
         private void ultraToolbarsManager1_ToolClick(object sender, ToolClickEventArgs e)
@@ -484,23 +484,23 @@ namespace GalraNo.Interfaces.QueueManager
 
         private void DeleteButtonClicked()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.DeleteButtonClicked called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.DeleteButtonClicked called");
             this.MainApp.Delete();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.DeleteButtonClicked exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.DeleteButtonClicked exited");
         }
 
         private void RevertSelected()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.RevertSelected called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.RevertSelected called");
             this.MainApp.RevertSelected();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.RevertSelected exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.RevertSelected exited");
         }
 
         private void RevertAll()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.RevertAll called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.RevertAll called");
             this.MainApp.RevertAll();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.RevertAll exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.RevertAll exited");
         }
 
         private void ClearFilters()
@@ -510,16 +510,16 @@ namespace GalraNo.Interfaces.QueueManager
 
         private void CommitAll()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.CommitAll called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.CommitAll called");
             this.MainApp.CommitAll();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.CommitAll exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.CommitAll exited");
         }
 
         private void CommitSelected()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.CommitSelected called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.CommitSelected called");
             this.MainApp.CommitSelected();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.CommitSelected exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.CommitSelected exited");
         }
 
         /// <summary>
@@ -536,7 +536,7 @@ namespace GalraNo.Interfaces.QueueManager
         /// </summary>
         private void OrphanedViewClicked()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.OrphanedViewClicked called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.OrphanedViewClicked called");
             try
             {
                 var form = new OrphanedViewForm
@@ -549,10 +549,10 @@ namespace GalraNo.Interfaces.QueueManager
             }
             catch (System.Exception ex)
             {
-                Core.Logging.Logger.Error("InterfaceQueueControl.OrphanedViewClick threw exception: " + ex);
+                GalraNo.Core.Logging.Logger.Error("InterfaceQueueControl.OrphanedViewClick threw exception: " + ex);
             }
 
-            Core.Logging.Logger.Trace("InterfaceQueueControl.OrphanedViewClicked exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.OrphanedViewClicked exited");
         }
 
         /// <summary>
@@ -561,7 +561,7 @@ namespace GalraNo.Interfaces.QueueManager
         /// </summary>
         private void AutomatchOptionsClicked()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.AutomatchOptionsClicked called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.AutomatchOptionsClicked called");
             try
             {
                 LabResultsEntry.Globals.Instance.SetConnection(new LabResultsEntry.Security.LoggedOnUser(UserSession.Instance.User.UserId, UserSession.Instance.User.EnterpriseId, UserSession.Instance.User.PracticeId));
@@ -570,10 +570,10 @@ namespace GalraNo.Interfaces.QueueManager
             }
             catch (System.Exception ex)
             {
-                Core.Logging.Logger.Error("InterfaceQueueControl.AutomatchOptionsClicked threw exception: " + ex);
+                GalraNo.Core.Logging.Logger.Error("InterfaceQueueControl.AutomatchOptionsClicked threw exception: " + ex);
             }
 
-            Core.Logging.Logger.Trace("InterfaceQueueControl.AutomatchOptionsClicked exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.AutomatchOptionsClicked exited");
         }
 
         private void FinishButtonClicked()
@@ -583,30 +583,30 @@ namespace GalraNo.Interfaces.QueueManager
 
         private void AutoMatchSelected()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.AutoMatchSelected called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.AutoMatchSelected called");
             this.MainApp.AutoMatchSelected();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.AutoMatchSelected exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.AutoMatchSelected exited");
         }
 
         private void MarkInvalidPlacerForSelected()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MarkInvalidPlacerForSelected called.");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MarkInvalidPlacerForSelected called.");
             this.MainApp.MarkSelectedInvalidPlacerNumbers();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MarkInvalidPlacerForSelected exited.");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MarkInvalidPlacerForSelected exited.");
         }
 
         private void MarkInvalidPlacerForAll()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MarkInvalidPlacerForAll called.");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MarkInvalidPlacerForAll called.");
             this.MainApp.MarkAllInvalidPlacerNumbers();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.MarkInvalidPlacerForAll exited.");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.MarkInvalidPlacerForAll exited.");
         }
 
         private void AutoMatchAll()
         {
-            Core.Logging.Logger.Trace("InterfaceQueueControl.AutoMatchAll called");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.AutoMatchAll called");
             this.MainApp.AutoMatchAll();
-            Core.Logging.Logger.Trace("InterfaceQueueControl.AutoMatchAll exited");
+            GalraNo.Core.Logging.Logger.Trace("InterfaceQueueControl.AutoMatchAll exited");
         }
 
         private void FilterButtonClicked()

@@ -582,7 +582,7 @@ namespace GalraNo.Interfaces.QueueManager
             e.Layout.Bands[0].Columns[@"DATESTAMP"].CellActivation = Activation.NoEdit;
             e.Layout.Bands[0].Columns[@"DOB_Formatted"].CellActivation = Activation.NoEdit;
 
-            e.Layout.Override.AllowRowLayoutColMoving = GridBagLayoutAllowMoving.AllowAll;
+            e.Layout.Override.AllowRowLayoutColMoving = Infragistics.Win.Layout.GridBagLayoutAllowMoving.AllowAll;
 
             if (showCheckBoxSelectColumn == true)
             {

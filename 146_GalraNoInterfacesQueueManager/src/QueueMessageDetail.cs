@@ -58,8 +58,8 @@ namespace GalraNo.Interfaces.QueueManager
             // permission changes for the current user.
             permissionsMediator.AddListener(queueMessageDetailTree1);
             transformLoader = new TransformResourceLoader("GalraNo.Interfaces.Common.StyleSheet.CDA_NGMU2.xsl");
-            documentFactory = new ViewableDocumentFacadeFactory(new Core.Logging.LogWriterWrapper(GalraNo.Core.Logging.Logger.DefaultLogTarget), new TransformResourceLoader("GalraNo.Interfaces.Common.StyleSheet.CDA_NGMU2.xsl"));
-            repository = new IntrfQueueRepository(new Core.Logging.LogWriterWrapper(GalraNo.Core.Logging.Logger.DefaultLogTarget));
+            documentFactory = new ViewableDocumentFacadeFactory(new GalraNo.Core.Logging.LogWriterWrapper(GalraNo.Core.Logging.Logger.DefaultLogTarget), new TransformResourceLoader("GalraNo.Interfaces.Common.StyleSheet.CDA_NGMU2.xsl"));
+            repository = new IntrfQueueRepository(new GalraNo.Core.Logging.LogWriterWrapper(GalraNo.Core.Logging.Logger.DefaultLogTarget));
             // The main application is passed on to the detail tree, which uses it for the current
             // user.
             queueMessageDetailTree1.MainApp = mainApp;

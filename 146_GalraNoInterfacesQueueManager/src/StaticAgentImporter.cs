@@ -6,7 +6,7 @@ using GalraNo.Core.Logging;
 using GalraNo.Data;
 using GalraNo.Interfaces.Common;
 using GalraNo.Interfaces.RosettaMgr;
-using GalraNo.Interfaces.RosettaMgr.ConfigManager;
+using static GalraNo.Interfaces.RosettaMgr.ConfigManager;
 
 namespace GalraNo.Interfaces.QueueManager
 {

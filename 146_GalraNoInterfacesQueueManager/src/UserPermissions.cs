@@ -67,5 +67,27 @@ namespace GalraNo.Interfaces.QueueManager
                 return this.userToken.OperationAllowed(780);
             }
         }
+
+        // No source gives the positions of these two operations: new positions, uniqueness only.
+        private const int C_BATCH_EXPORT_OPERATION = 914601;
+        private const int C_ALLOW_ORPHAN_OPERATION = 914602;
+
+        /// <summary>Batch exports (quality reporting, clinical summaries) may be queued: an operation right.</summary>
+        public bool BatchExport
+        {
+            get
+            {
+                return this.userToken.OperationAllowed(C_BATCH_EXPORT_OPERATION);
+            }
+        }
+
+        /// <summary>Queue rows may be made orphans: an operation right.</summary>
+        public bool AllowOrphan
+        {
+            get
+            {
+                return this.userToken.OperationAllowed(C_ALLOW_ORPHAN_OPERATION);
+            }
+        }
     }
 }

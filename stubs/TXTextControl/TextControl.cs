@@ -14,7 +14,7 @@ namespace TXTextControl
     public enum ImageSaveMode { SaveAsData = 0, ExcludeImageFromStream = 2 }
     public enum ImageInsertionMode { AsCharacter = 0, DisplaceText = 1 }
     public enum InsertionMode { Insert = 0, Overwrite = 1 }
-    public enum ViewMode { Normal = 0, PageView = 1 }
+    public enum ViewMode { Normal = 0, PageView = 1, TabStops = 3 /* new value: 146 names it, no source gives its number */ }
     public enum FontUnderlineStyle { None = 0, SingleLine = 1 }
     public delegate void TextFieldEventHandler(object sender, TextFieldEventArgs e);
     public enum MeasuringUnit { Twips = 0, Points = 1, Centimeters = 2, Inches = 3, Millimeters = 4 }

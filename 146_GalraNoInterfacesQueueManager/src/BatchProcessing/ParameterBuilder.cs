@@ -12,12 +12,18 @@ namespace GalraNo.Interfaces.QueueManager.BatchProcessing
     {
         public static string CreateCCDAParameters(IClinicalSummaryInputResult input)
         {
+            return CreateCCDAParameters(input.OnBehalfOfProviderId, input.Reason);
+        }
+
+        /// <summary>The same parameters from the provider id and reason themselves (the batch export form's way).</summary>
+        public static string CreateCCDAParameters(string onBehalfOfProviderId, string reason)
+        {
             XElement parameters = new XElement("parameters",
                 new XElement("profile", "Longitudinal"),
                 new XElement("medicalSummary",
-                    new XElement("generatedOnBehalfOfproviderId", input.OnBehalfOfProviderId),
+                    new XElement("generatedOnBehalfOfproviderId", onBehalfOfProviderId),
                     new XElement("referral",
-                        new XElement("reason", input.Reason))));
+                        new XElement("reason", reason))));
 
             return parameters.ToString();
         }

@@ -15,7 +15,7 @@ namespace GalraNo.Interfaces.QueueManager.BatchProcessing
     /// </summary>
     public class QualityReportingAgentParameterBuilder : IAgentParameterBuilder
     {
-        private IAgentInfoFactory AgentFactory { get; set; }
+        public IAgentInfoFactory AgentFactory { get; private set; }
         private readonly Measures measures;
 
         /// <summary>
@@ -51,7 +51,7 @@ namespace GalraNo.Interfaces.QueueManager.BatchProcessing
             var assembly = Assembly.LoadFrom("GalraNo.Interfaces.DTL.dll");
             using (var resource = assembly.GetManifestResourceStream("GalraNo.Interfaces.DTL.CDA.Qrda.MeasuersWithDataElements.xml"))
             {
-                return GalraNoXmlSerializer.Deserialize<Measures>(resource);
+                return GalraNo.Hie.Core.GalraNoXmlSerializer.Deserialize<Measures>(resource);
             }
         }
 

@@ -112,7 +112,7 @@ namespace GalraNo.Interfaces.QueueManager.BusinessLogic
             {
                 Result.HoldCount++;
             }
-            else if (singleResult == MessageProcessResult.Skip)
+            else if (singleResult == MessageProcessResult.Skipped)
             {
                 Result.SkipCount++;
             }

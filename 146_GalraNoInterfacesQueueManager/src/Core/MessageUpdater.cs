@@ -64,7 +64,7 @@ namespace GalraNo.Interfaces.QueueManager.Core
         {
             var upgradeMgr = new IREMUpgrade.IREMUpgradeMgr(irem);
             var upgradeResult = upgradeMgr.Upgrade(queueId);
-            if (upgradeResult.Status == UpgradeResult.UpgradeResultStatus.Error)
+            if (upgradeResult.Status == UpgradeResult.UpgradeResultStatus.Failure)
             {
                 var errorString = this.GetErrorStringFromUpgradeResult(upgradeResult);
                 this.ErrorReporter.ReportError("Error Upgrading Message", errorString);

@@ -4,6 +4,7 @@ namespace GalraNo.Interfaces.QueueManager.Database
 {
     using Contracts.Database;
     using IREM;
+    using Contracts.IREM;
     using LabResults;
     using GalraNo.Core;
     using GalraNo.Core.Logging;

@@ -71,25 +71,25 @@ namespace GalraNo.Interfaces.QueueManager.LabResults
 		{
 			// Each criterion only applies when it is in the set, so a set with no criteria matches
 			// any patient on the order.
-			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.PersonNumber))
+			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.MatchPerson))
 			{
 				if (labResultPatient.PersonNumber != orderPatient.PersonNumber)
 					return false;
 			}
 
-			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.SSN))
+			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.MatchSSN))
 			{
 				if (labResultPatient.SSN != orderPatient.SSN)
 					return false;
 			}
 
-			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.DOB))
+			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.MatchDOB))
 			{
 				if (labResultPatient.DOB != orderPatient.DOB)
 					return false;
 			}
 
-			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.Name))
+			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.MatchName))
 			{
 				// Names are compared without regard to case using the current culture; the other
 				// fields are exact.
@@ -99,7 +99,7 @@ namespace GalraNo.Interfaces.QueueManager.LabResults
 					return false;
 			}
 
-			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.HomePhone))
+			if (autoMatchCriteria.Contains(AutoMatchCriteria.AutoMatchCriterionTypes.MatchPhone))
 			{
 				// Needs ContactInfo and Home to be non-null on both patients.
 				if (labResultPatient.ContactInfo.Home.Number != orderPatient.ContactInfo.Home.Number)

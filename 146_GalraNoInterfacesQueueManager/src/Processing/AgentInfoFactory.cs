@@ -3,7 +3,7 @@ using GalraNo.Interfaces.QueueManager.Contracts.Processing;
 using GalraNo.Interfaces.QueueManager.Contracts.Core;
 using GalraNo.Interfaces.Common;
 using GalraNo.Core.Configuration;
-using GalraNo.Interfaces.RosettaMgr.ConfigManager;
+using static GalraNo.Interfaces.RosettaMgr.ConfigManager;
 using GalraNo.Interfaces.RosettaMgr;
 
 namespace GalraNo.Interfaces.QueueManager.Processing
@@ -50,8 +50,8 @@ namespace GalraNo.Interfaces.QueueManager.Processing
         private Agent CreateAgent(string agentName, string agentType)
         {
             AgentInformation agentInformation = new AgentInformation(agentName, agentType, "DotNetImportAgent", "ItemPool.dll", new DatabaseInfo(AppConfig.Instance.GetDSN(), AppConfig.Instance.GetUID(),
-                AppConfig.Instance.GetPWD(), Utilities.GetDatabaseServer(AppConfig.Instance.GetDSN()),
-                Utilities.GetDatabase(AppConfig.Instance.GetDSN())));
+                AppConfig.Instance.GetPWD(), GalraNo.Interfaces.RosettaMgr.Utilities.GetDatabaseServer(AppConfig.Instance.GetDSN()),
+                GalraNo.Interfaces.RosettaMgr.Utilities.GetDatabase(AppConfig.Instance.GetDSN())));
 
             // Enum.Parse throws if the agent type's Direction, DtlFormat or ProcessingType text
             // has no matching enum member.

@@ -6,6 +6,7 @@ namespace GalraNo.Interfaces.QueueManager.Processing
 	using DTL;
 	using Common;
 	using BusinessLogicLayer;
+	using TransportLayer;
 
 	/// <summary>
 	/// Re-runs one parked message through the import pipeline and records the outcome on the row

@@ -11,16 +11,17 @@ namespace Infragistics.Win
 {
     public enum DefaultableBoolean { Default, True, False }
     public enum Alpha { Default, UseAlphaLevel, Opaque, Transparent }
-    public enum GradientStyle { Default, None, Vertical, Horizontal, VerticalBump, GlassTop50, BackwardDiagonal, ForwardDiagonal }
+    public enum GradientStyle { Default, None, Vertical, Horizontal, VerticalBump, GlassTop50, BackwardDiagonal, ForwardDiagonal, GlassTop37 }
     public enum GradientAlignment { Default, Element, Client, Form }
     public enum HAlign { Default, Left, Center, Right }
     public enum VAlign { Default, Top, Middle, Bottom }
     public enum TextTrimming { Default, None, Character, Word, EllipsisCharacter, EllipsisWord }
     public enum ScaleImage { Never, Always }
     public enum HeaderStyle { Default, Standard, WindowsXPCommand, XPThemed }
-    public enum EmbeddableElementDisplayStyle { Default, Standard, Office2007, VisualStudio2005, WindowsVista }
-    public enum UIElementButtonStyle { Default, Button, Flat, Borderless, Office2003BorderlessButton, Office2007RibbonButton, VisualStudio, VisualStudio2005Button, WindowsVista, WindowsVistaButton, WindowsXPCommandButton }
+    public enum EmbeddableElementDisplayStyle { Default, Standard, Office2007, VisualStudio2005, WindowsVista, System }
+    public enum UIElementButtonStyle { Default, Button, Flat, Borderless, Office2003BorderlessButton, Office2007RibbonButton, VisualStudio, VisualStudio2005Button, WindowsVista, WindowsVistaButton, WindowsXPCommandButton, WindowsXPButton, ButtonSoft, FlatBorderless, Office2010Button }
     public enum UIElementBorderStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised, InsetSoft, RaisedSoft, Etched }
+    public enum ButtonDisplayStyle { Always }
 
     /// <summary>
     /// The steps of drawing one element, each offered to the draw filter (a filter that returns True

@@ -24,6 +24,7 @@ namespace Infragistics.Win
         public ValueListItem Add(string displayText) { var i = new ValueListItem(displayText, displayText); items.Add(i); return i; }
         public ValueListItem Add(object dataValue, string displayText) { var i = new ValueListItem(dataValue, displayText); items.Add(i); return i; }
         public void Clear() => items.Clear();
+        public void Remove(ValueListItem item) => items.Remove(item);
         public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
@@ -43,6 +44,12 @@ namespace Infragistics.Win
     }
 
     public class EditorWithText : EmbeddableEditorBase { }
+
+    /// <summary>Shows a cell's true/false value as a check box.</summary>
+    public class CheckEditor : EmbeddableEditorBase
+    {
+        public System.Drawing.ContentAlignment CheckAlign { get; set; } = System.Drawing.ContentAlignment.MiddleLeft;
+    }
 
     public class EditorWithMask : EditorWithText
     {

@@ -3,6 +3,7 @@
 // value follow the selected row (the DisplayMember and ValueMember columns), with a drop-down list of
 // the rows that picks one on a click, and arrow keys that move through the rows.
 using System;
+using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
@@ -111,6 +112,30 @@ namespace Infragistics.Win.UltraWinGrid
         public event EventHandler ValueChanged;
 
         public TextBox Textbox => textbox;
+
+        public CheckedListSettings CheckedListSettings { get; } = new CheckedListSettings();
+        public string NullText { get; set; }
+        public System.Drawing.Size PreferredDropDownSize { get; set; }
+        public Infragistics.Win.AutoCompleteMode AutoCompleteMode { get; set; }
+
+        /// <summary>The rows whose CheckedListSettings.CheckStateMember cell holds true (none while no member is named).</summary>
+        public List<UltraGridRow> CheckedRows
+        {
+            get
+            {
+                string member = CheckedListSettings.CheckStateMember;
+                var result = new List<UltraGridRow>();
+                if (string.IsNullOrEmpty(member) || DisplayLayout.Bands.Count == 0 || !DisplayLayout.Bands[0].Columns.Exists(member))
+                    return result;
+                foreach (UltraGridRow row in Rows)
+                {
+                    object v = row.GetCellValue(member);
+                    if (v is bool b && b) result.Add(row);
+                    else if (v is System.Windows.Forms.CheckState cs && cs == System.Windows.Forms.CheckState.Checked) result.Add(row);
+                }
+                return result;
+            }
+        }
 
         /// <summary>Binds the combo to a data source and member at once.</summary>
         public void SetDataBinding(object dataSource, string dataMember)

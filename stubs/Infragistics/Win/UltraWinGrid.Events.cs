@@ -133,7 +133,7 @@ namespace Infragistics.Win.UltraWinGrid
     {
         public event InitializeLayoutEventHandler InitializeLayout;
         /// <summary>Declared for callers; the stand-in draws no filter row, so it never raises it.</summary>
-        public event EventHandler<AfterRowFilterChangedEventArgs> AfterRowFilterChanged;
+        public event AfterRowFilterChangedEventHandler AfterRowFilterChanged;
         public event EventHandler<BeforeSelectChangeEventArgs> BeforeSelectChange;
         public event EventHandler<BeforeSortChangeEventArgs> BeforeSortChange;
         public event EventHandler<BandEventArgs> AfterSortChange;
@@ -144,12 +144,12 @@ namespace Infragistics.Win.UltraWinGrid
         public event EventHandler<DoubleClickHeaderEventArgs> DoubleClickHeader;
         public event EventHandler<BeforeColRegionScrollEventArgs> BeforeColRegionScroll;
         public event EventHandler<RowEventArgs> BeforeRowActivate;
-        public event EventHandler<CancelableCellEventArgs> BeforeCellActivate;
+        public event CancelableCellEventHandler BeforeCellActivate;
         public event EventHandler<RowEventArgs> AfterRowCollapsed;
         public event EventHandler<RowEventArgs> AfterRowExpanded;
         public event EventHandler<RowEventArgs> AfterRowInsert;
         public event EventHandler AfterExitEditMode;
-        public event EventHandler<BeforeExitEditModeEventArgs> BeforeExitEditMode;
+        public event BeforeExitEditModeEventHandler BeforeExitEditMode;
         public event EventHandler<CancelEventArgs> BeforeEnterEditMode;
         public event EventHandler<FilterRowEventArgs> FilterRow;
         public event EventHandler<BeforeCellUpdateEventArgs> BeforeCellUpdate;

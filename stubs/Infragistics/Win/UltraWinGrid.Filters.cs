@@ -19,8 +19,39 @@ namespace Infragistics.Win.UltraWinGrid
             CompareValue = compareValue;
         }
 
-        public FilterComparisionOperator ComparisionOperator { get; }
-        public object CompareValue { get; }
+        /// <summary>A condition on that column's values.</summary>
+        public FilterCondition(UltraGridColumn column, FilterComparisionOperator comparisionOperator, object compareValue)
+            : this(comparisionOperator, compareValue)
+        {
+            Column = column;
+        }
+
+        /// <summary>A condition read back from serialized form (operator and value; no column).</summary>
+        protected FilterCondition(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context)
+            : this((FilterComparisionOperator)info.GetInt32("ComparisionOperator"), info.GetValue("CompareValue", typeof(object)))
+        {
+        }
+
+        /// <summary>A condition whose operator and value are set after (no column).</summary>
+        public FilterCondition() { }
+
+        public FilterComparisionOperator ComparisionOperator { get; set; }
+        public object CompareValue { get; set; }
+        /// <summary>The column the condition is on (null for a condition made without one).</summary>
+        public UltraGridColumn Column { get; }
+
+        /// <summary>Whether the row passes: its cell of Column passes (any of its cells for a condition without a column).</summary>
+        public virtual bool MeetsCriteria(UltraGridRow row)
+        {
+            if (Column != null)
+                return Passes(row.Cells[Column].Value);
+            foreach (UltraGridCell cell in row.Cells)
+            {
+                if (Passes(cell.Value))
+                    return true;
+            }
+            return false;
+        }
 
         /// <summary>Whether a value passes the condition (values compare as text, numbers and dates by value).</summary>
         public bool Passes(object value)
@@ -56,6 +87,9 @@ namespace Infragistics.Win.UltraWinGrid
             Add(condition);
             return condition;
         }
+
+        /// <summary>The conditions, as an array.</summary>
+        public object[] All => ToArray();
     }
 
     /// <summary>The column filters of a band, one a column, made when first asked for.</summary>
@@ -77,6 +111,12 @@ namespace Infragistics.Win.UltraWinGrid
                 }
                 return filter;
             }
+        }
+
+        /// <summary>Drops the conditions of every column.</summary>
+        public void ClearAllFilters()
+        {
+            foreach (var filter in Filters.Values) filter.FilterConditions.Clear();
         }
     }
 

@@ -44,8 +44,8 @@ namespace Infragistics.Win.UltraWinGrid
     public enum UltraGridAction { EnterEditMode, ExitEditMode, ToggleDropdown, CloseDropdown, NextCell, PrevCell, NextRow, PrevRow, CopySelectedCells }
     public enum SortComparisonType { Default, CaseSensitive }
     public enum FilterComparisonType { Default, CaseSensitive }
-    public enum FilterOperandStyle { Default, None, Disabled, Edit, DropDownList, Combo }
-    public enum FilterOperatorDefaultValue { Equals, NotEquals, LessThan, GreaterThan, GreaterThanOrEqualTo, Like, Match, NotLike, StartsWith, EndsWith, Contains }
+    public enum FilterOperandStyle { Default, None, Disabled, Edit, DropDownList, Combo, Custom }
+    public enum FilterOperatorDefaultValue { Equals, NotEquals, LessThan, GreaterThan, GreaterThanOrEqualTo, Like, Match, NotLike, StartsWith, EndsWith, Contains, LikeAnd }
     [Flags] public enum FilterOperatorDropDownItems { Default = 0, None = 1, Equals = 2, NotEquals = 4, LessThan = 8, GreaterThan = 32, GreaterThanOrEqualTo = 64, Like = 128, Contains = 256, All = 0x7fffffff }
     public enum FilterClearButtonLocation { Default, Row, Hidden }
 
@@ -383,6 +383,8 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Exists(string key) => List.Any(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase));
         public int IndexOf(UltraGridColumn column) => List.IndexOf(column);
         public UltraGridColumn Add(string key) { var c = new UltraGridColumn(band, key, typeof(object), false); List.Add(c); return c; }
+        /// <summary>An unbound column with a made-up key (its Key may be set after).</summary>
+        public UltraGridColumn Add() => Add("Column" + List.Count);
         public UltraGridColumn Add(string key, string caption) { var c = Add(key); c.Header.Caption = caption; return c; }
         public UltraGridColumn Insert(int index, string key) { var c = new UltraGridColumn(band, key, typeof(object), false); List.Insert(index, c); return c; }
         /// <summary>Design-time columns (UltraGridColumn), added unbound unless the band already has them.</summary>
@@ -851,6 +853,7 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridRow this[int index] => List[index];
         public bool Contains(UltraGridRow row) => List.Contains(row);
         public void Add(UltraGridRow row) { row.Selected = true; }
+        public void AddRange(UltraGridRow[] rows) { foreach (var r in rows) r.Selected = true; }
         public void Remove(UltraGridRow row) { row.Selected = false; }
         public void Clear()
         {

@@ -94,6 +94,13 @@ namespace Infragistics.Win.UltraWinTabControl
         public bool Active => TabControl.ActiveTab == this;
         /// <summary>The 1-based row the tab is laid out in.</summary>
         public int RowNumber => TabControl.RowOf(this) + 1;
+
+        /// <summary>Takes the tab off its control and frees its page.</summary>
+        public void Dispose()
+        {
+            if (TabControl != null && Index >= 0) TabControl.Tabs.RemoveAt(Index);
+            TabPage?.Dispose();
+        }
     }
 
     public class UltraTabsCollection : IEnumerable<UltraTab>
@@ -115,6 +122,15 @@ namespace Infragistics.Win.UltraWinTabControl
             return tab;
         }
         public UltraTab Add(string key) => Add(key, key);
+        /// <summary>A new tab at that place.</summary>
+        public UltraTab Insert(int index)
+        {
+            var tab = new UltraTab(owner, null, string.Empty);
+            list.Insert(Math.Max(0, Math.Min(index, list.Count)), tab);
+            owner.Controls.Add(tab.TabPage);
+            owner.Invalidate();
+            return tab;
+        }
         /// <summary>Adds a tab made with its page.</summary>
         public UltraTab Add(UltraTab tab) { AddRange(new[] { tab }); return tab; }
         /// <summary>Adds tabs made with their pages (the designer's way).</summary>

@@ -15,7 +15,7 @@ namespace Infragistics.Win.UltraWinToolbars
     public enum RuntimeCustomizationOptions { None = 0, All = -1 }
 
     /// <summary>Settings that a tool's instances share (caption, enabled state, display style).</summary>
-    public class SharedProps
+    public partial class SharedProps
     {
         public string Caption { get; set; }
         public string CustomizerCaption { get; set; }
@@ -23,10 +23,11 @@ namespace Infragistics.Win.UltraWinToolbars
         public bool Visible { get; set; } = true;
         public bool Spring { get; set; }
         public ToolDisplayStyle DisplayStyle { get; set; }
+        public string ToolTipText { get; set; }
     }
 
     /// <summary>Settings of one tool instance on a toolbar.</summary>
-    public class InstanceProps
+    public partial class InstanceProps
     {
         public int Width { get; set; }
     }
@@ -53,7 +54,7 @@ namespace Infragistics.Win.UltraWinToolbars
         public InstanceProps InstanceProps { get; } = new InstanceProps();
     }
 
-    public class ButtonTool : ToolBase
+    public partial class ButtonTool : ToolBase
     {
         public ButtonTool(string key) : base(key) { }
     }
@@ -63,7 +64,7 @@ namespace Infragistics.Win.UltraWinToolbars
         public LabelTool(string key) : base(key) { }
     }
 
-    public class ToolsCollection : List<ToolBase>
+    public partial class ToolsCollection : List<ToolBase>
     {
         internal UltraToolbarsManager Manager { get; set; }
 
@@ -98,9 +99,10 @@ namespace Infragistics.Win.UltraWinToolbars
     public class UltraToolbarSettings
     {
         public DefaultableBoolean FillEntireRow { get; set; }
+        public Appearance Appearance { get; set; } = new Appearance();
     }
 
-    public class UltraToolbar : Infragistics.Shared.KeyedSubObjectBase
+    public partial class UltraToolbar : Infragistics.Shared.KeyedSubObjectBase
     {
         public UltraToolbar(string key) { Key = key; Tools = new ToolsCollection(); NonInheritedTools = Tools; }
         public string Text { get; set; }
@@ -150,7 +152,7 @@ namespace Infragistics.Win.UltraWinToolbars
 
     public delegate void ToolClickEventHandler(object sender, ToolClickEventArgs e);
 
-    public class UltraToolbarsManager : Component, ISupportInitialize
+    public partial class UltraToolbarsManager : Component, ISupportInitialize
     {
         public UltraToolbarsManager() { Tools = new ToolsCollection { Manager = this }; Toolbars = new ToolbarsCollection { Manager = this }; }
         public UltraToolbarsManager(IContainer container) : this() { container?.Add(this); }
@@ -160,7 +162,7 @@ namespace Infragistics.Win.UltraWinToolbars
         public ToolbarSettings ToolbarSettings { get; } = new ToolbarSettings();
         public Appearance Appearance { get; } = new Appearance();
         public int DesignerFlags { get; set; }
-        public ContainerControl DockWithinContainer { get; set; }
+        public Control DockWithinContainer { get; set; }
         public Type DockWithinContainerBaseType { get; set; }
         public bool LockToolbars { get; set; }
         public DefaultableBoolean RightAlignedMenus { get; set; }

@@ -13,9 +13,11 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinTree
 {
+    public enum ViewStyle { Default, Standard, Classic }
+    public enum NodeConnectorStyle { Default, Solid }
     public enum NodeStyle { Default, Standard, CheckBox, CheckBoxTriState, Synchronized }
     public enum SelectType { Default, None, Single, Extended, SingleAutoDrag }
-    public enum ScrollBounds { ScrollToLastItem, ScrollToFill, NoneOrFirst }
+    public enum ScrollBounds { ScrollToLastItem, ScrollToFill, NoneOrFirst, Default }
     public enum SortType { Default, None, Ascending, Descending }
     public enum NodeDoubleClickAction { Default, None }
 
@@ -224,6 +226,12 @@ namespace Infragistics.Win.UltraWinTree
 
     public class UltraTree : Control, ISupportInitialize
     {
+        /// <summary>Drawing settings kept for callers; the stand-in draws the same way whatever they hold.</summary>
+        public ViewStyle ViewStyle { get; set; }
+        public NodeConnectorStyle NodeConnectorStyle { get; set; }
+        public System.Drawing.Color NodeConnectorColor { get; set; }
+        public System.Drawing.Color ImageTransparentColor { get; set; }
+
         private const int Indent = 16;
         private readonly List<UltraTreeNode> shown = new List<UltraTreeNode>();
         private int updating;

@@ -4,6 +4,7 @@ using GalraNo.Interfaces.QueueManager.Contracts.BatchProcessing;
 using GalraNo.Interfaces.QueueManager.Contracts.BatchProcessing.QRDA;
 using GalraNo.Interfaces.QueueManager.Contracts.Processing;
 using GalraNo.Interfaces.RosettaMgr;
+using GalraNo.Interfaces.Common;
 
 namespace GalraNo.Interfaces.QueueManager.BatchProcessing.QRDA
 {

@@ -6,5 +6,8 @@ namespace GalraNo.Interfaces.QueueManager.Contracts.BatchProcessing
     {
         List<string> BuildAgentParameters(string agentName, string fromDate, string toDate);
         string CreateAgentParamteresBasedOnCmsNumber(string fromDate, string toDate, string cmsNumber);
+
+        /// <summary>Makes the agents whose options the parameters are built from.</summary>
+        GalraNo.Interfaces.QueueManager.Contracts.Processing.IAgentInfoFactory AgentFactory { get; }
     }
 }

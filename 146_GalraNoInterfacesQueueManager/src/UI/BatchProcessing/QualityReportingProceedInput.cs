@@ -49,6 +49,12 @@ namespace GalraNo.Interfaces.QueueManager.UI.BatchProcessing
 			}
 		}
 
+		/// <summary>Shows how many patient records a batch would take.</summary>
+		public void Preview(int count)
+		{
+			MessageBox.Show(count + " " + "Patient Records Found.", "Preview");
+		}
+
 		#endregion
 	}
 }

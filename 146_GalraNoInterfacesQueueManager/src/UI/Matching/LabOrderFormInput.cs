@@ -68,10 +68,10 @@ namespace GalraNo.Interfaces.QueueManager.UI.Matching
                 new LabOrderWrapper(){
                     OrderNumber = labOrder["ORDER_ID"],
                     PlacerOrderNumber = labOrder["UFO_NUM"],
-                    Location = new Location() { 
+                    Location = new GalraNo.Interfaces.QueueManager.Contracts.IREM.Location() { 
                         LocationId = labOrder["TEST_LOCATION"],
                     },
-                    Provider = new Provider() { 
+                    Provider = new GalraNo.Interfaces.QueueManager.Contracts.IREM.Provider() { 
                         ProviderId = labOrder.OrderProvider["PROVIDER_ID"],
                         FirstName = labOrder.OrderProvider["FIRST_NAME"],
                         MiddleName = labOrder.OrderProvider["MIDDLE_NAME"],

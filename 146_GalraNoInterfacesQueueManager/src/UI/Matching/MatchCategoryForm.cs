@@ -11,6 +11,8 @@ namespace GalraNo.Interfaces.QueueManager.UI.Matching
     using Core;
     using Data;
     using Contracts.IREM;
+    using GalraNo.Core;
+    using GalraNo.Data;
 
     /// <summary>
     /// Dialog for ticking match categories. Items are keyed by cat_id and show the trimmed

@@ -8,7 +8,7 @@ using GalraNo.Core;
 using GalraNo.Data;
 using GalraNo.Core.Data;
 using GalraNo.Core.Logging;
-using GalraNo.Core.InstanceMgr;
+using static GalraNo.Core.InstanceMgr;
 using GalraNo.Interfaces.QueueManager.Contracts.UI.Matching;
 using GalraNo.Interfaces.QueueManager.LocalUserSettings;
 using Infragistics.Win.Misc;
@@ -112,7 +112,7 @@ namespace GalraNo.Interfaces.QueueManager.UI.Matching
         {
             // The table is built inside the using block, so the client is still open while it is
             // created and is disposed as soon as this returns.
-            using( DatabaseClient client = new DatabaseClient( ProcessInstance.Instance ) )
+            using( DatabaseClient client = new DatabaseClient( ProcessInstance ) )
                 return new SmartDataTable( labTestsSQL, client, Concurrency.None, new SmartParam( "@OrderNum", m_OrderNum ) );
         }
 

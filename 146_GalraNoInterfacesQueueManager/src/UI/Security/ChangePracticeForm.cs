@@ -69,7 +69,7 @@ namespace GalraNo.Interfaces.QueueManager.UI.Security
                 DialogResult = DialogResult.OK;
                 Close();
             }
-            else if (status.Status == ChangePracticeStatus.NothingSelected)
+            else if (status.Status == ChangePracticeStatus.NoSelection)
             {
                 new InformationBox
                 {
