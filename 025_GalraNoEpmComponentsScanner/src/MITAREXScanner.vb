@@ -158,7 +158,7 @@ Public Class MITAREXScanner
             twain = New ImGearTWAIN
             twain.WindowHandle = Application.OpenForms(0).Handle
             twain.UseUI = False
-            ImageGear.Windows.Forms.ImGearColorBookSettings.InitializeColorBooks()
+            ImageGear.Core.ImGearColorBookSettings.InitializeColorBooks()
 
             sources = twain.DataSources
 
@@ -176,7 +176,9 @@ Public Class MITAREXScanner
             ' with LoadWithoutConnection = True.
             TwainDeviceCount = 0
         Finally
-            twain.Dispose()
+            If Not (twain Is Nothing) Then
+                twain.Dispose()
+            End If
             twain = Nothing
         End Try
 

@@ -10,7 +10,7 @@ Friend Class frmCapture
 	Private mbDirty As Boolean
     Private imgPic As Object
     Private mbSuccessfulLoad As Boolean
-    Private moWebCamera As TALBETRAWebCam
+    Private moWebCamera As NGEPMWebCam
 
 
     Public Property Dirty() As Boolean
@@ -243,7 +243,7 @@ ErrHnd:
     Public Sub Go()
         InitForm()
 
-        moWebCamera = New TALBETRAWebCam
+        moWebCamera = New NGEPMWebCam
         moWebCamera.Go()
         mbSuccessfulLoad = LoadCaptureDevices()
 
@@ -258,7 +258,7 @@ ErrHnd:
 
     Private Sub InitForm()
 
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(MITAREXImages.LoadImageIcon(MITAREXImages.IconType.iePictureCapture), Bitmap).GetHicon)
+        Me.Icon = System.Drawing.Icon.FromHandle(CType(MITAREXImages.LoadImageIcon(MITAREXImages.IconType.WebCamera), Bitmap).GetHicon)
 
     End Sub
 

@@ -318,7 +318,7 @@ Partial Friend Class frmScanner
                 ImGearColorBookSettings.InitializeColorBooks()
                 ImGearCommonFormats.Initialize()
             Catch ex As ImGearException
-                If ex.ErrorCode <> ImGearErrorCodes.FeatureNotLicensed Then
+                If ex.ErrorCode <> ImGearErrorCodes.NOT_LICENSED Then
                     mcMisc.MMErrorMsg(ex, "frmScanner", "InitializeDrarivan")
                 End If
             Catch ex As Exception
@@ -629,7 +629,7 @@ Partial Friend Class frmScanner
         Catch ex As ImGearException
             ' Other ImageGear errors also leave twain as Nothing; only TwainInternalError touches
             ' the load flags.
-            If ex.ErrorCode = ImGearErrorCodes.TwainInternalError Then
+            If ex.ErrorCode = ImGearErrorCodes.TWAIN_FAILURE Then
                 If mbLoadWithoutConnection Then
                     mbSuccessfulLoad = True
                 End If
@@ -959,11 +959,11 @@ Partial Friend Class frmScanner
                             End If
                             Select Case iIndex
                                 Case 0
-                                    artGUI1.ToolBar.Button = ImGearARTMarkType.Blackout
-                                    artGUI1.Mode = ImGearARTModes.Mark
+                                    artGUI1.ToolBar.Button = ImGearARTMarkType.REDACTION
+                                    artGUI1.Mode = ImGearARTModes.EDIT
                                 Case 1
-                                    artGUI2.ToolBar.Button = ImGearARTMarkType.Blackout
-                                    artGUI2.Mode = ImGearARTModes.Mark
+                                    artGUI2.ToolBar.Button = ImGearARTMarkType.REDACTION
+                                    artGUI2.Mode = ImGearARTModes.EDIT
                             End Select
                         End If
 
@@ -998,13 +998,13 @@ Partial Friend Class frmScanner
                                 Dim strm1 As System.IO.Stream = New System.IO.MemoryStream
                                 ' The page is converted to an uncompressed BMP in memory so GDI+
                                 ' can read it for the clipboard.
-                                ImGearFileFormats.SavePage(igScan1.Page, strm1, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.BMP_UNCOMPRESSED)
+                                ImGearFileFormats.SavePage(igScan1.Page, strm1, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.BMP_UNCOMP)
                                 Dim iml As Image = Image.FromStream(strm1)
                                 Clipboard.SetImage(iml)
                                 strm1.Close()
                             Case 1
                                 Dim strm2 As System.IO.Stream = New System.IO.MemoryStream
-                                ImGearFileFormats.SavePage(igScan2.Page, strm2, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.BMP_UNCOMPRESSED)
+                                ImGearFileFormats.SavePage(igScan2.Page, strm2, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.BMP_UNCOMP)
                                 Dim im2 As Image = Image.FromStream(strm2)
                                 Clipboard.SetImage(im2)
                                 strm2.Close()
@@ -1061,7 +1061,7 @@ Partial Friend Class frmScanner
                                 ' form as its starting image.
                                 If Not igScan1.Page Is Nothing Then
                                     Dim strm As System.IO.Stream = New System.IO.MemoryStream
-                                    ImGearFileFormats.SavePage(igScan1.Page, strm, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.BMP_UNCOMPRESSED)
+                                    ImGearFileFormats.SavePage(igScan1.Page, strm, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.BMP_UNCOMP)
 
 
                                     oCapture.CaptureImage = Image.FromStream(strm)
@@ -1070,7 +1070,7 @@ Partial Friend Class frmScanner
                             Case 1
                                 If Not igScan2.Page Is Nothing Then
                                     Dim strm As System.IO.Stream = New System.IO.MemoryStream
-                                    ImGearFileFormats.SavePage(igScan2.Page, strm, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.BMP_UNCOMPRESSED)
+                                    ImGearFileFormats.SavePage(igScan2.Page, strm, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.BMP_UNCOMP)
                                     oCapture.CaptureImage = Image.FromStream(strm)
                                     strm.Close()
                                 End If
@@ -1283,7 +1283,7 @@ Partial Friend Class frmScanner
                         igScan1.Refresh()
                         ImGearFileFormats.SavePage(igScan1.Page, strm, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.PNG)
                     Else
-                        ImGearFileFormats.SavePage(igScan1.Page, strm, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.TIFF)
+                        ImGearFileFormats.SavePage(igScan1.Page, strm, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.TIF)
                     End If
 
                     strm.Close()
@@ -1304,7 +1304,7 @@ Partial Friend Class frmScanner
                         igScan1.Refresh()
                         ImGearFileFormats.SavePage(igScan2.Page, strm2, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.PNG)
                     Else
-                        ImGearFileFormats.SavePage(igScan2.Page, strm2, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.TIFF)
+                        ImGearFileFormats.SavePage(igScan2.Page, strm2, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.TIF)
                     End If
 
                     strm2.Close()
@@ -1523,11 +1523,11 @@ Partial Friend Class frmScanner
         Dim bitDepth As Integer = igPageView.Page.DIB.BitDepth
 
         'Burn Annotations when Annotations are added
-        Dim oPage As ImGearPage = ImGearART.BurnIn(igPageView.Page, artGui.Page)
+        Dim oPage As ImGearPage = ImGearART.BurnIn(igPageView.Page, artGui.Page, ImGearARTBurnInOptions.ALL, Nothing)
 
         'Bring down the Bit Depth of ImGearPage in case of Blackout annotation
         Dim ReduCtopt As New ImGearReductionOptions()
-        Dim ColorSapaceID As New ImGearColorSpace(ImGearColorSpaceIDs.Color)
+        Dim ColorSapaceID As New ImGearColorSpace(ImGearColorSpaceIDs.Indexed)
         ' Only 1-, 4- and 8-bit sources are reduced, and deeper pages keep whatever depth burn-in
         ' produced. 1 and 4 bits use a fixed palette, and 8 bits use median cut.
         Select Case bitDepth
@@ -1536,7 +1536,7 @@ Partial Friend Class frmScanner
             Case 4
                 ImGearRasterProcessing.Reduce(CType(oPage, ImGearRasterPage), ColorSapaceID, New Integer() {4}, ImGearReductionMethods.FixedPalette, Nothing)
             Case 8
-                ImGearRasterProcessing.Reduce(CType(oPage, ImGearRasterPage), ColorSapaceID, New Integer() {8}, ImGearReductionMethods.MedianCut, Nothing)
+                ImGearRasterProcessing.Reduce(CType(oPage, ImGearRasterPage), ColorSapaceID, New Integer() {8}, ImGearReductionMethods.MEDIAN, Nothing)
         End Select
 
         'Set the new page in page view

@@ -12,6 +12,11 @@ namespace ImageGear.ART.Forms
 		/// <summary>
 		/// i_g20
 		/// </summary>
-		ART20
+		ART20,
+		/// <summary>
+		/// Named by 025 (scanner) for its black-out toolbar: neither prefix, so not an ART 3.0 toolbar. A new
+		/// value; only uniqueness matters.
+		/// </summary>
+		Basic
 	};
 }

@@ -795,6 +795,8 @@ Public Enum PermPosModule
     PatientsProviders = 9411
     PersonDemographics = 9412
     PositionEmployer = 9413
+    ' Scanner (025): its form checks this module only for the patient picture, so it is the person picture's.
+    Scanner = ngPersonPictureSecure
     subPM = 9414
     ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
     mmUserPreferences = ngUserPreferenceSecure

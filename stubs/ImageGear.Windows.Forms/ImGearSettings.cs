@@ -7,7 +7,9 @@ namespace ImageGear.Core
         imgcpReadOnly = 0,
         imgcpEnabled = 1,
         // Another version's name (094): profiles that wait to be enabled by hand.
-        Manual = imgcpReadOnly
+        Manual = imgcpReadOnly,
+        // Another version's name (025): the same check before the profiles are enabled.
+        Import = imgcpReadOnly
     }
 
     public static class ImGearColorProfileSettings

@@ -217,6 +217,11 @@ namespace ColorConversion
 					dib = HalftoneReducer.ReduceHalftone(src, methodOptions.Halftone);
 					break;
 
+				case ImGearReductionMethods.FixedPalette:
+					FixedPaletteReducer.ValidateFixedPalette(src, ColorSpace, Depths);
+					dib = FixedPaletteReducer.Reduce(src, Depths[0]);
+					break;
+
 				case ImGearReductionMethods.MEDIAN:
 					MedianCutReducer.ValidateMedianCut(src, ColorSpace, Depths, methodOptions.Median);
 					dib = MedianCutReducer.ReduceMedianCut(src, methodOptions.Median);
@@ -691,6 +696,83 @@ namespace ColorConversion
 				return dst;
 			}
 
+		}
+
+		/// <summary>
+		/// Written from its caller (025's scanner, which brings a burned-in page back to 1 or 4 bits): each pixel
+		/// takes the nearest entry of the fixed palette, with no dithering. 1 bit is black below a grey level of
+		/// 128 and white from it; 4 bits use the default 16-colour palette.
+		/// </summary>
+		private static class FixedPaletteReducer
+		{
+			public static void ValidateFixedPalette(ImGearDIB src, ImGearColorSpace ColorSpace, int[] Depths)
+			{
+				ValidateSource(src, ColorSpace, true, true);
+				if ((Depths[0] != 1) && (Depths[0] != 4))
+				{
+					ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE,
+						"output bit depth must be 1 or 4.", Depths[0]);
+				}
+			}
+
+			public static ImGearDIB Reduce(ImGearDIB src, int outBits)
+			{
+				ImGearRGBQuad[] srcPal = src.Palette;
+				ImGearColorSpaceIDs dt = src.ColorSpace.Value & ImGearColorSpaceIDs.ColorMask;
+				ImGearDIB dst = outBits == 1 ? ColorReducer.Data2Index(src) : ColorReducer.Data2Index(src, null);
+				PaletteLookup lookup = outBits == 1 ? null : new PaletteLookup(dst.Palette);
+				var sit = RowAccessor.CreateRowAccessor(src);
+				var dit = RowAccessor.CreateStreamingRowAccessor(dst);
+				uint[] rgb = new uint[3];
+				for (int row = 0; row < src.Height; ++row)
+				{
+					sit.MoveTo(row);
+					dit.MoveTo(row);
+					for (int col = 0; col < src.Width; ++col)
+					{
+						sit.RowBuffer.Read();
+						switch (dt)
+						{
+							case ImGearColorSpaceIDs.RGB:
+								rgb[0] = sit.RowBuffer.pf[0];
+								rgb[1] = sit.RowBuffer.pf[1];
+								rgb[2] = sit.RowBuffer.pf[2];
+								break;
+							case ImGearColorSpaceIDs.Indexed:
+								uint index = sit.RowBuffer.pf[0];
+								if (srcPal != null)
+								{
+									rgb[0] = srcPal[index].Red;
+									rgb[1] = srcPal[index].Green;
+									rgb[2] = srcPal[index].Blue;
+								}
+								else
+								{
+									rgb[0] = rgb[1] = rgb[2] = index;
+								}
+								break;
+							case ImGearColorSpaceIDs.Grayscale:
+								rgb[0] = rgb[1] = rgb[2] = sit.RowBuffer.pf[0];
+								break;
+							default:
+								rgb[0] = rgb[1] = rgb[2] = 0;
+								break;
+						}
+						if (lookup == null)
+						{
+							dit.RowBuffer.pf[0] = ColorReducer.GetGrayscale(rgb) >= 128 ? 1u : 0u;
+						}
+						else
+						{
+							dit.RowBuffer.pf[0] = lookup.LookupMap[(rgb[0] >> 4) * lookup.GreenLevels * lookup.BlueLevels
+								+ (rgb[1] >> 4) * lookup.BlueLevels + (rgb[2] >> 4)];
+						}
+						dit.RowBuffer.Write();
+					}
+					dit.FlushRow();
+				}
+				return dst;
+			}
 		}
 
 		private static class BitonalReducer

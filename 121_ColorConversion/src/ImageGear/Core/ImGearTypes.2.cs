@@ -652,7 +652,10 @@ namespace ImageGear.Core
         // Named by the annotation module (266): a secured operation that the access rights do not permit.
         ERROR_ART_NO_ACCESS,
         // Named by 187 (common formats): a metadata node asked for is not there.
-        NOT_FOUND
+        NOT_FOUND,
+        // Named by 025 (scanner): a scanner that is not ready. The TWAIN module reports device conditions as
+        // TWAIN_FAILURE, so nothing raises it; a new value, only uniqueness matters.
+        ScannerNotReady
 
     };
 

@@ -154,6 +154,16 @@ namespace ImageGear.Processing
 		}
 
 		/// <summary>
+		/// Reduces the page to the (indexed) colour space with the given depths by the reduction method
+		/// (025's scanner calls it after a burn-in).
+		/// </summary>
+		public static void Reduce(ImGearRasterPage page, ImGearColorSpace colorSpace, int[] depths, ImGearReductionMethods method, ImGearReductionOptions options)
+		{
+			Require(Verifier.CanApplyReduce(page, method));
+			page.InternalDIB = ColorReducer.Reduce(page.DIB, colorSpace, depths, method, options);
+		}
+
+		/// <summary>
 		/// The contrast, brightness and gamma of the colour channels, in the automatic mode.
 		/// </summary>
 		public static void AdjustContrast(ImGearRasterPage page, double contrast, double brightness, double gamma)

@@ -198,6 +198,8 @@ namespace ImageGear.Processing
                 return ColorReducer.ValidateSource(page.DIB, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), false, false);
             case ImGearReductionMethods.POPULARITY:
                 return ColorReducer.ValidateSource(page.DIB, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), false, false);
+            case ImGearReductionMethods.FixedPalette:
+                return ColorReducer.ValidateSource(page.DIB, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), true, false);
             case ImGearReductionMethods.SCALE:
                 // SCALE makes no ValidateSource call, so passing the checks above is enough.
                 return true;

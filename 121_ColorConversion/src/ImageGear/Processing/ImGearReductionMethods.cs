@@ -12,5 +12,8 @@ public enum ImGearReductionMethods
 	MEDIAN,
 	OCTREE,
 	POPULARITY,
-	SCALE
+	SCALE,
+	// Named by 025 (scanner): the nearest colour of a fixed palette, without dithering. A new value at the
+	// end; only uniqueness matters.
+	FixedPalette = 100
 }

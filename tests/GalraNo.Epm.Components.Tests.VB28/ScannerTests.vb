@@ -1,0 +1,214 @@
+Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports GalraNo.Epm.Components.Scanner
+Imports GalraNo.Epm.Components.Misc
+Imports GalraNo.Epm.Components.Odbc
+Imports GalraNo.Epm.Components.Security
+
+' The scanner (025), started as the insurance card and person screens (060, 094) start it:
+' MITAREXScanner with the host's misc and database objects, then Scan. The imaging toolkit's TWAIN
+' object is built behind its licence check, which refuses here (no key), so the scanner object finds
+' no device and the scanning form opens without a connection.
+Public Class ScannerTests
+
+    Private Const ScannerForm As String = "Scanning Device Input"
+
+    ' The text of a message box (Mono's message box form keeps it in msgbox_text).
+    Private Shared Function MessageText(ByVal f As Form) As String
+        Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return If(field Is Nothing, Nothing, CStr(field.GetValue(f)))
+    End Function
+
+    ' The first error a window's event raised, as the host's thread-exception handler sees it.
+    Private Shared eventError As Exception
+
+    ' Runs the call on a UI thread with a host form open (the scanner object needs one); the
+    ' scanning form is handed to onScanner once, then cancelled; message boxes are noted and closed.
+    Private Shared Function Run(ByVal [call] As Func(Of Short), ByVal onScanner As Action(Of Form), ByVal messages As List(Of String), ByVal windows As List(Of String)) As Short
+        eventError = Nothing
+        Dim handled As Boolean = False
+        Return UiDriver.Run(Function()
+                                AddHandler Application.ThreadException, Sub(s, a) If eventError Is Nothing Then eventError = a.Exception
+                                Dim host As New Form With {.Text = "host"}
+                                host.Show()
+                                Try
+                                    Return [call]()
+                                Finally
+                                    host.Close()
+                                End Try
+                            End Function,
+                            Sub(f)
+                                If f.Text = "host" Then Exit Sub
+                                If Not windows.Contains(f.Text) Then windows.Add(f.Text)
+                                If f.Text = ScannerForm Then
+                                    If Not handled Then
+                                        handled = True
+                                        onScanner(f)
+                                    Else
+                                        UiDriver.Find(Of Button)(f, "cmdCancel").PerformClick()
+                                    End If
+                                Else
+                                    messages.Add(MessageText(f))
+                                    f.Close()
+                                End If
+                            End Sub)
+    End Function
+
+    ' The insurance card scan: the TWAIN object is refused by its licence, so the scanner object
+    ' lists no device; the scanning form opens with the card's front and back views, and Cancel
+    ' gives action 2.
+    <Fact>
+    Public Sub InsuranceCardScanOpensTheScanningFormWithoutADevice()
+        Dim messages As New List(Of String), windows As New List(Of String)
+        Dim oScanner As MITAREXScanner = Nothing
+        Dim captions As String() = Nothing
+        Dim result = Run(Function()
+                             oScanner = New MITAREXScanner(New MITAREXMisc(), New NGEPMCDB())
+                             oScanner.ScanningMode = ScanningModes.ngModeInsCard
+                             Return oScanner.Scan()
+                         End Function,
+                         Sub(f)
+                             captions = {UiDriver.Find(Of Label)(f, "_lblImage_0").Text, UiDriver.Find(Of Label)(f, "_lblImage_1").Text}
+                             UiDriver.Find(Of Button)(f, "cmdCancel").PerformClick()
+                         End Sub, messages, windows)
+        Assert.Equal(0, oScanner.TwainDeviceCount)
+        Assert.Equal(New String() {ScannerForm}, windows.ToArray())
+        Assert.Equal(New String() {"Front:", "Back:"}, captions)
+        Assert.Equal(2S, result)
+        Assert.Equal("", oScanner.ImageFile1)
+    End Sub
+
+    ' A scan on the form with a TWAIN object as a licensed program holds it (made without its
+    ' constructor, whose licence check refuses here): the device is opened through the data source
+    ' manager, TWAIN_32.dll, which this machine does not have. The form reports that the device
+    ' cannot be opened and, with no source open, that none is open for scanning.
+    <Fact>
+    Public Sub AScanOpensTheDeviceThroughTheTwainManagerDll()
+        Dim messages As New List(Of String)
+        UiDriver.Run(Function()
+                         Dim t As Type = GetType(MITAREXScanner).Assembly.GetType("GalraNo.Epm.Components.Scanner.frmScanner")
+                         Dim oForm = CType(Activator.CreateInstance(t, New MITAREXMisc(), New NGEPMCDB(), New MITAREXSecurity()), Form)
+                         Dim twain = CType(FormatterServices.GetUninitializedObject(GetType(ImageGear.TWAIN.ImGearTWAIN)), ImageGear.TWAIN.ImGearTWAIN)
+                         GC.SuppressFinalize(twain)
+                         Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+                         t.GetField("twain", flags).SetValue(oForm, twain)
+                         t.GetField("miScannerCount", flags).SetValue(oForm, 1S)
+                         t.GetField("msDefaultScanner", flags).SetValue(oForm, "Scanner")
+                         t.GetMethod("StartScan", flags).Invoke(oForm, New Object() {0S})
+                         oForm.Dispose()
+                         Return True
+                     End Function,
+                     Sub(f)
+                         messages.Add(MessageText(f))
+                         f.Close()
+                     End Sub)
+        Assert.Equal(2, messages.Count)
+        Assert.StartsWith("Unable to open the selected imaging device (Scanner).", messages(0))
+        Assert.Contains("TWAIN_32", messages(0))
+        Assert.StartsWith("No scanner is currently open for scanning", messages(1))
+    End Sub
+
+    ' The acquire button's menu is worked out (insurance card mode grants every action) and placed
+    ' under the button through user32's GetWindowRect, which Mono's user32 does not have (error 453):
+    ' the form reports that the action cannot be performed and stays open.
+    <Fact>
+    Public Sub TheAcquireMenuStopsAtUser32()
+        Dim messages As New List(Of String), windows As New List(Of String)
+        Run(Function()
+                Dim oScanner As New MITAREXScanner(New MITAREXMisc(), New NGEPMCDB())
+                oScanner.ScanningMode = ScanningModes.ngModeInsCard
+                Return oScanner.Scan()
+            End Function,
+            Sub(f) UiDriver.Find(Of Button)(f, "_cmdStartScan").PerformClick(),
+            messages, windows)
+        Assert.Equal(1, messages.Count)
+        Assert.StartsWith("Unable to perform specified action.", messages(0))
+        Assert.Contains(" 453" & vbCr & "GetWindowRect", messages(0))
+    End Sub
+
+    ' The patient picture scan opens the form; its load asks the security object for the scanner
+    ' module's rights before anything else, which with no one signed on fails.
+    <Fact>
+    Public Sub PatientPictureScanStopsAtTheRightsCheck()
+        Dim messages As New List(Of String), windows As New List(Of String)
+        Dim result = Run(Function()
+                             Dim oScanner As New MITAREXScanner(New MITAREXMisc(), New NGEPMCDB())
+                             oScanner.ScanningMode = ScanningModes.ngModePatientPicture
+                             oScanner.NGSecurity = New MITAREXSecurity()
+                             Return oScanner.Scan()
+                         End Function,
+                         Sub(f) UiDriver.Find(Of Button)(f, "cmdCancel").PerformClick(),
+                         messages, windows)
+        Assert.Equal(New String() {ScannerForm}, windows.ToArray())
+        Assert.IsType(Of NullReferenceException)(eventError)
+        Assert.Contains("MITAREXSecurity.CheckModuleViewAccess", eventError.StackTrace)
+        Assert.Contains("frmScanner.frmScanner_Load", eventError.StackTrace)
+        Assert.Equal(2S, result)
+    End Sub
+
+    ' A mode other than the card and the picture is refused with a message; no form opens.
+    <Fact>
+    Public Sub AnUnknownModeIsRefusedWithoutAForm()
+        Dim messages As New List(Of String), windows As New List(Of String)
+        Dim result = Run(Function()
+                             Dim oScanner As New MITAREXScanner(New MITAREXMisc(), New NGEPMCDB())
+                             oScanner.ScanningMode = CType(5, ScanningModes)
+                             Return oScanner.Scan()
+                         End Function,
+                         Sub(f)
+                         End Sub, messages, windows)
+        Assert.Equal(New String() {"NGEPMScanner.Scan - Invalid scan mode."}, messages.ToArray())
+        Assert.Equal(0S, result)
+    End Sub
+
+    ' The webcam's driver list is read from avicap32.dll's capGetDriverDescriptionA, which Mono
+    ' does not have.
+    <Fact>
+    Public Sub TheWebcamDriverListStopsAtAvicap32()
+        Dim ex = Record.Exception(Sub() Call New NGEPMWebCam().Go())
+        Assert.IsType(Of DllNotFoundException)(ex)
+        Assert.Contains("avicap32", ex.Message)
+    End Sub
+
+    ' Removing a patient picture with no person deletes nothing and reports success; the database
+    ' object (not connected here) is not asked.
+    <Fact>
+    Public Sub RemovingAPictureWithoutAPersonDeletesNothing()
+        Dim oScanner As MITAREXScanner = Nothing
+        Dim removed = UiDriver.Run(Function()
+                                       Dim host As New Form
+                                       host.Show()
+                                       oScanner = New MITAREXScanner(New MITAREXMisc(), New NGEPMCDB())
+                                       host.Close()
+                                       oScanner.ScanningMode = ScanningModes.ngModePatientPicture
+                                       oScanner.ImageID1 = "IMG1"
+                                       Return oScanner.DeleteImageFromDB()
+                                   End Function, Sub(f) f.Close())
+        Assert.True(removed)
+        Assert.Equal("IMG1", oScanner.ImageID1)
+    End Sub
+
+    ' Storing a new patient picture makes a new image ID, then writes the file through the
+    ' database object's binary write, which fails here (not connected): the failure is shown, the
+    ' person is not linked and False is returned, the new ID staying in ImageID1.
+    <Fact>
+    Public Sub StoringANewPictureStopsAtTheBinaryWrite()
+        Dim messages As New List(Of String), windows As New List(Of String)
+        Dim oScanner As MITAREXScanner = Nothing
+        Dim stored As Boolean = True
+        Run(Function()
+                oScanner = New MITAREXScanner(New MITAREXMisc(), New NGEPMCDB())
+                oScanner.ScanningMode = ScanningModes.ngModePatientPicture
+                oScanner.ImageFile1 = "picture.png"
+                oScanner.PersonID = "P1"
+                stored = oScanner.WriteImageToDB()
+                Return 0
+            End Function, Sub(f)
+                          End Sub, messages, windows)
+        Assert.False(stored)
+        Assert.Equal(1, messages.Count)
+        Assert.StartsWith("Error with DBWriteBinary:Insert. Error = ", messages(0))
+        Assert.True(Guid.TryParse(oScanner.ImageID1, Nothing))
+    End Sub
+
+End Class
