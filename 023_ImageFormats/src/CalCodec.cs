@@ -67,7 +67,7 @@ namespace ImageFormats
             // size is 0×0, and with no rdens the resolution numerators are 0 over 1.
             header.fh.Compression = 0;
             header.fh.BitCount = 1;
-            header.fh.Orient = ImGearOrientationModes.TopLeft;
+            header.fh.Orient = ImGearOrientationModes.TOP_LEFT;
             header.fh.Width = header.fh.Height = 0;
             header.fh.Res.XDenominator = header.fh.Res.YDenominator = 1;
             header.fh.Res.XNumerator = header.fh.Res.YNumerator = 0;
@@ -98,52 +98,52 @@ namespace ImageFormats
                 // in tagId2Name (13), and records may appear in any order. A block that matches no
                 // known keyword is dropped without an error, and a repeated keyword overwrites the
                 // earlier block.
-                byte[] tmp = stream.Read(128);
+                byte[] tmp = stream.ReadBytes(128);
                 // CmpBytes compares only the keyword's length, so the keyword must open the
                 // record. The stored value is the whole 128-byte block, keyword included.
-                if (CmpBytes(tmp, AsciiConverter.StringToASCII(SOURCE_DOC_ID_HEADER)))
+                if (CmpBytes(tmp, TextCodec.GetDefaultBytes(SOURCE_DOC_ID_HEADER)))
                     hblock.SourceDocId = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(DEST_DOC_ID_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(DEST_DOC_ID_HEADER)))
                     hblock.DestDocId = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(TEXT_FILE_ID_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(TEXT_FILE_ID_HEADER)))
                     hblock.TextFileId = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(FIGURE_ID_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(FIGURE_ID_HEADER)))
                     hblock.FigureId = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(SOURCE_GRAPHIC_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(SOURCE_GRAPHIC_HEADER)))
                     hblock.SourceGraph = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(DOC_CLS_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(DOC_CLS_HEADER)))
                     hblock.DocClass = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(RASTER_TYPE_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(RASTER_TYPE_HEADER)))
                     hblock.RasterType = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(ORIENTATION_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(ORIENTATION_HEADER)))
                     hblock.Orientation = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(PEL_COUNT_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(PEL_COUNT_HEADER)))
                     hblock.PelCount = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(DENSITY_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(DENSITY_HEADER)))
                     hblock.Density = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(NOTES_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(NOTES_HEADER)))
                     hblock.Notes = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(SPEC_VERSION_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(SPEC_VERSION_HEADER)))
                     hblock.SpecVersion = tmp;
-                else if (CmpBytes(tmp, AsciiConverter.StringToASCII(FOSI_PUBKLAR_ID_HEADER)))
+                else if (CmpBytes(tmp, TextCodec.GetDefaultBytes(FOSI_PUBKLAR_ID_HEADER)))
                     hblock.fosipubid = tmp;
             }
             // This pads the header out to 16 records. With 13 known keywords it reads 3 × 128 =
             // 384 bytes, so the pixel data begins at byte 16 × 128 = 2048. If an entry is added to
             // tagId2Name, this read shrinks by the same amount.
-            hblock.Padding = stream.Read(128 * (16 - tagId2Name.Length));
+            hblock.Padding = stream.ReadBytes(128 * (16 - tagId2Name.Length));
 
             if (readMetaData)
             {
                 // Each record found becomes one leaf, holding the raw 128 bytes as Char data.
                 // Records that are absent add no leaf at all.
-                header.CreateMetadata(new ImGearMetadataTree(ImGearMetadataFormats.Bin, 2));
+                header.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearCAL, 2);
 
                 if (hblock.SourceDocId != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagSourceDocumentID,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.SRCDOCID,
                             hblock.SourceDocId,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -151,8 +151,8 @@ namespace ImageFormats
                 if (hblock.DestDocId != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagDestinationDocumentID,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.DSTDOCID,
                             hblock.DestDocId,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -160,8 +160,8 @@ namespace ImageFormats
                 if (hblock.TextFileId != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagTextFileID,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.TXTFILID,
                             hblock.TextFileId,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -169,8 +169,8 @@ namespace ImageFormats
                 if (hblock.FigureId != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagFigureID,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.FIGID,
                             hblock.FigureId,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -178,8 +178,8 @@ namespace ImageFormats
                 if (hblock.SourceGraph != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagSourceGraphic,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.SRCGPH,
                             hblock.SourceGraph,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -187,8 +187,8 @@ namespace ImageFormats
                 if (hblock.DocClass != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagDocumentClass,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.DOCCLS,
                             hblock.DocClass,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -196,8 +196,8 @@ namespace ImageFormats
                 if (hblock.RasterType != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagRasterType,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.RTYPE,
                             hblock.RasterType,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -205,8 +205,8 @@ namespace ImageFormats
                 if (hblock.Orientation != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagRasterOrientation,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.RORIENT,
                             hblock.Orientation,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -214,8 +214,8 @@ namespace ImageFormats
                 if (hblock.PelCount != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagRasterPelCount,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.RPELCNT,
                             hblock.PelCount,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -223,8 +223,8 @@ namespace ImageFormats
                 if (hblock.Density != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagRasterDensity,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.RDENSITY,
                             hblock.Density,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -232,24 +232,24 @@ namespace ImageFormats
                 if (hblock.Notes != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagNotes,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.NOTES,
                             hblock.Notes,
                             ImGearNativeDataTypes.STRING,
                             false));
                 if (hblock.SpecVersion != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagSpecificationVersion,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.SPECVERSION,
                             hblock.SpecVersion,
                             ImGearNativeDataTypes.STRING,
                             false));
                 if (hblock.fosipubid != null)
                     header.Metadata.Children.Add(
                         new ImGearMetadataLeaf(
-                            ImGearMetadataFormats.Bin,
-                            (int)ImGearCALTagIDs.CALTagFOSIPublicationId,
+                            ImGearMetadataFormats.ImGearCAL,
+                            (int)ImGearCALTagIDs.FOSIPUBID,
                             hblock.fosipubid,
                             ImGearNativeDataTypes.STRING,
                             false));
@@ -272,23 +272,23 @@ namespace ImageFormats
                     co = 10 * co + hblock.Orientation[j] - 48;
 
                 // Only these eight ro/co pairs change the orientation. Any other pair, or a record
-                // with no digits, keeps the TopLeft default set above.
+                // with no digits, keeps the TOP_LEFT default set above.
                 if (ro == 270 && co == 270)
-                    header.fh.Orient = ImGearOrientationModes.TopLeftMirroredVertical;
+                    header.fh.Orient = ImGearOrientationModes.BOTTOM_LEFT;
                 else if (ro == 270 && co == 90)
-                    header.fh.Orient = ImGearOrientationModes.TopLeftMirroredVerticalRotated90CW;
+                    header.fh.Orient = ImGearOrientationModes.LEFT_TOP;
                 else if (ro == 90 && co == 270)
-                    header.fh.Orient = ImGearOrientationModes.TopLeftMirroredVerticalRotated90CCW;
+                    header.fh.Orient = ImGearOrientationModes.RIGHT_BOTTOM;
                 else if (ro == 90 && co == 90)
-                    header.fh.Orient = ImGearOrientationModes.Rotated180Degrees;
+                    header.fh.Orient = ImGearOrientationModes.BOTTOM_RIGHT;
                 else if (ro == 180 && co == 270)
-                    header.fh.Orient = ImGearOrientationModes.RightBottomMirroredHorisontal;
+                    header.fh.Orient = ImGearOrientationModes.TOP_RIGHT;
                 else if (ro == 180 && co == 90)
-                    header.fh.Orient = ImGearOrientationModes.RightBottomMirroredHorisontalRotated90CW;
+                    header.fh.Orient = ImGearOrientationModes.RIGHT_TOP;
                 else if (ro == 0 && co == 270)
-                    header.fh.Orient = ImGearOrientationModes.TopLeft;
+                    header.fh.Orient = ImGearOrientationModes.TOP_LEFT;
                 else if (ro == 0 && co == 90)
-                    header.fh.Orient = ImGearOrientationModes.TopLeftRotated90CCW;
+                    header.fh.Orient = ImGearOrientationModes.LEFT_BOTTOM;
             }
             if (hblock.PelCount != null)
             {
@@ -318,11 +318,11 @@ namespace ImageFormats
             }
             // This is the fixed bilevel palette: index 0 is black and index 1 is white. It must
             // agree with the BlackIsZero colour space used in CreatePage.
-            header.SetPalette(new ImGearRGBQuad[2]);
+            header.Palette = new ImGearRGBQuad[2];
 
-            header.Pal[0].Red = header.Pal[0].Green = header.Pal[0].Blue = 0;
-            header.Pal[1].Red = header.Pal[1].Green = header.Pal[1].Blue = 255;
-            header.Pal[0].Reserved = header.Pal[1].Reserved = 0;
+            header.Palette[0].Red = header.Palette[0].Green = header.Palette[0].Blue = 0;
+            header.Palette[1].Red = header.Palette[1].Green = header.Palette[1].Blue = 255;
+            header.Palette[0].Reserved = header.Palette[1].Reserved = 0;
 
             return header;
         }
@@ -335,7 +335,7 @@ namespace ImageFormats
             // consulted when building the colour space list.
             cs.Add(new PixelFormat(ImGearColorSpaceIDs.I, 1, 0, null));
 
-            ConversionResult savingParams = SavingParamsBuilder.Prepare(page, cs, saveOptions, allocateBuffers);
+            ConversionResult savingParams = RasterConversion.PrepareForSave(page, cs, saveOptions, allocateBuffers);
             return savingParams;
         }
 
@@ -345,13 +345,13 @@ namespace ImageFormats
             // A file is accepted when it starts with srcsys:, srcdocid: or specversion:.
             if (!stream.CheckLength(256)) return false;
             // The byte order is set to MSB at detection time, before the stream is read.
-            stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
-            byte[] buffer = stream.Read(256);
-            if (CmpBytes(buffer, AsciiConverter.StringToASCII("srcsys:")))
+            stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
+            byte[] buffer = stream.ReadBytes(256);
+            if (CmpBytes(buffer, TextCodec.GetDefaultBytes("srcsys:")))
                 return true;
-            if (CmpBytes(buffer, AsciiConverter.StringToASCII("srcdocid:")))
+            if (CmpBytes(buffer, TextCodec.GetDefaultBytes("srcdocid:")))
                 return true;
-            if (CmpBytes(buffer, AsciiConverter.StringToASCII("specversion:")))
+            if (CmpBytes(buffer, TextCodec.GetDefaultBytes("specversion:")))
                 return true;
             return false;
         }
@@ -405,21 +405,21 @@ namespace ImageFormats
         /// </summary>
         private static TagId2Name[] tagId2Name = new TagId2Name[]
         {
-    		new TagId2Name(ImGearCALTagIDs.CALTagSourceDocumentID, SOURCE_DOC_ID_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagDestinationDocumentID, DEST_DOC_ID_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagTextFileID, TEXT_FILE_ID_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagFigureID, FIGURE_ID_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagSourceGraphic, SOURCE_GRAPHIC_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagDocumentClass, DOC_CLS_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagRasterType, RASTER_TYPE_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagRasterOrientation, ORIENTATION_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagRasterPelCount, PEL_COUNT_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagRasterDensity, DENSITY_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagNotes, NOTES_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagSpecificationVersion, SPEC_VERSION_HEADER),
-    		new TagId2Name(ImGearCALTagIDs.CALTagFOSIPublicationId, FOSI_PUBKLAR_ID_HEADER)
+    		new TagId2Name(ImGearCALTagIDs.SRCDOCID, SOURCE_DOC_ID_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.DSTDOCID, DEST_DOC_ID_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.TXTFILID, TEXT_FILE_ID_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.FIGID, FIGURE_ID_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.SRCGPH, SOURCE_GRAPHIC_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.DOCCLS, DOC_CLS_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.RTYPE, RASTER_TYPE_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.RORIENT, ORIENTATION_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.RPELCNT, PEL_COUNT_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.RDENSITY, DENSITY_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.NOTES, NOTES_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.SPECVERSION, SPEC_VERSION_HEADER),
+    		new TagId2Name(ImGearCALTagIDs.FOSIPUBID, FOSI_PUBKLAR_ID_HEADER)
         };
-        public class CalHeader : FormatInfoBase
+        public partial class CalHeader : FormatInfoBase
         {
             /// <summary>
             /// CALS pixel data is always CCITT Group 4.

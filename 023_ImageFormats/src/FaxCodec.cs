@@ -35,7 +35,7 @@ namespace ImageFormats
       igResolution.XNumerator = igResolution.YNumerator = 0;
       igResolution.XDenominator = igResolution.YDenominator = 1;
       page.DIB.ImageResolution = (IImGearResolution) igResolution;
-      page.Metadata.Child = (ImGearMetadataNode) header.a();
+      page.Metadata.Child = (ImGearMetadataNode) header.Metadata;
       return page;
     }
 
@@ -45,46 +45,46 @@ namespace ImageFormats
       bool readMetaData,
       Codecs.FormatOptions frmtOptions)
     {
-      stream.a(IGByteOrder.BIG_ENDIAN);
+      stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
       FaxCodec.FaxHeader faxHeader = new FaxCodec.FaxHeader();
-      faxHeader.fh.FileID = stream.a();
-      faxHeader.fh.Yorg = stream.a();
-      faxHeader.fh.Xorg = stream.a();
-      faxHeader.fh.Height = stream.a();
-      faxHeader.fh.Width = stream.a();
-      faxHeader.fh.BitsPerPixel = stream.a();
+      faxHeader.fh.FileID = stream.ReadInt16();
+      faxHeader.fh.Yorg = stream.ReadInt16();
+      faxHeader.fh.Xorg = stream.ReadInt16();
+      faxHeader.fh.Height = stream.ReadInt16();
+      faxHeader.fh.Width = stream.ReadInt16();
+      faxHeader.fh.BitsPerPixel = stream.ReadInt16();
       faxHeader.fh.Comp = stream.ReadByte();
       faxHeader.fh.Format = stream.ReadByte();
-      faxHeader.fh.CompVers = stream.a();
-      faxHeader.fh.Yaxis = stream.a();
-      faxHeader.fh.Xaxis = stream.a();
-      faxHeader.fh.BlockType = stream.a();
-      faxHeader.fh.DispMethod = stream.a();
-      faxHeader.fh.XSep = stream.a();
-      faxHeader.fh.YSep = stream.a();
-      faxHeader.fh.BlockLen = stream.b9();
-      faxHeader.fh.String = stream.c(480);
-      faxHeader.a(new ImGearRGBQuad[2]);
-      faxHeader.a()[0].Blue = faxHeader.a()[0].Green = faxHeader.a()[0].Red = (byte) 0;
-      faxHeader.a()[1].Blue = faxHeader.a()[1].Green = faxHeader.a()[1].Red = byte.MaxValue;
-      faxHeader.a()[0].Reserved = faxHeader.a()[1].Reserved = (byte) 0;
+      faxHeader.fh.CompVers = stream.ReadInt16();
+      faxHeader.fh.Yaxis = stream.ReadInt16();
+      faxHeader.fh.Xaxis = stream.ReadInt16();
+      faxHeader.fh.BlockType = stream.ReadInt16();
+      faxHeader.fh.DispMethod = stream.ReadInt16();
+      faxHeader.fh.XSep = stream.ReadInt16();
+      faxHeader.fh.YSep = stream.ReadInt16();
+      faxHeader.fh.BlockLen = stream.ReadInt32();
+      faxHeader.fh.String = stream.ReadBytes(480);
+      faxHeader.Palette = new ImGearRGBQuad[2];
+      faxHeader.Palette[0].Blue = faxHeader.Palette[0].Green = faxHeader.Palette[0].Red = (byte) 0;
+      faxHeader.Palette[1].Blue = faxHeader.Palette[1].Green = faxHeader.Palette[1].Red = byte.MaxValue;
+      faxHeader.Palette[0].Reserved = faxHeader.Palette[1].Reserved = (byte) 0;
       if (readMetaData)
       {
-        faxHeader.a(new ImGearMetadataTree(ImGearMetadataFormats.FMT_ZSIG, 33));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1104, (object) faxHeader.fh.BitsPerPixel, (object) ImGearNativeDataTypes.INT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1114, (object) faxHeader.fh.BlockLen, (object) ImGearNativeDataTypes.UINT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1106, (object) faxHeader.fh.Format, (object) ImGearNativeDataTypes.UINT16, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1105, (object) faxHeader.fh.Comp, (object) ImGearNativeDataTypes.UINT16, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1107, (object) faxHeader.fh.CompVers, (object) ImGearNativeDataTypes.INT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1111, (object) faxHeader.fh.DispMethod, (object) ImGearNativeDataTypes.INT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1110, (object) faxHeader.fh.BlockType, (object) ImGearNativeDataTypes.INT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1115, (object) global::b.AsciiConverter.a(faxHeader.fh.String.Length, faxHeader.fh.String, 0), (object) ImGearNativeDataTypes.RAW_DATA, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1109, (object) faxHeader.fh.Xaxis, (object) ImGearNativeDataTypes.INT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1108, (object) faxHeader.fh.Yaxis, (object) ImGearNativeDataTypes.INT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1101, (object) faxHeader.fh.Xorg, (object) ImGearNativeDataTypes.INT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1100, (object) faxHeader.fh.Yorg, (object) ImGearNativeDataTypes.INT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1113, (object) faxHeader.fh.YSep, (object) ImGearNativeDataTypes.INT32, false));
-        ((FormatInfoBase) faxHeader).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1112, (object) faxHeader.fh.XSep, (object) ImGearNativeDataTypes.INT32, false));
+        faxHeader.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.FMT_ZSIG, 33);
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1104, (object) faxHeader.fh.BitsPerPixel, ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1114, (object) faxHeader.fh.BlockLen, ImGearNativeDataTypes.UINT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1106, (object) faxHeader.fh.Format, ImGearNativeDataTypes.UINT16, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1105, (object) faxHeader.fh.Comp, ImGearNativeDataTypes.UINT16, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1107, (object) faxHeader.fh.CompVers, ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1111, (object) faxHeader.fh.DispMethod, ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1110, (object) faxHeader.fh.BlockType, ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1115, (object) TextCodec.GetDefaultString(faxHeader.fh.String.Length, faxHeader.fh.String, 0), ImGearNativeDataTypes.RAW_DATA, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1109, (object) faxHeader.fh.Xaxis, ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1108, (object) faxHeader.fh.Yaxis, ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1101, (object) faxHeader.fh.Xorg, ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1100, (object) faxHeader.fh.Yorg, ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1113, (object) faxHeader.fh.YSep, ImGearNativeDataTypes.INT32, false));
+        ((FormatInfoBase) faxHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.FMT_ZSIG, 1112, (object) faxHeader.fh.XSep, ImGearNativeDataTypes.INT32, false));
       }
       return (FormatInfoBase) faxHeader;
     }
@@ -98,7 +98,7 @@ namespace ImageFormats
     {
       ArrayList additionalConversionRules = new ArrayList();
       additionalConversionRules.Add((object) new PixelFormat(ImGearColorSpaceIDs.RGB, 1, 0, (object) null));
-      ConversionResult savingParams = global::c.SavingParamsBuilder.a((ImGearPage) page, additionalConversionRules, saveOptions, allocateBuffers);
+      ConversionResult savingParams = RasterConversion.PrepareForSave((ImGearPage) page, additionalConversionRules, saveOptions, allocateBuffers);
       return savingParams;
     }
 
@@ -106,7 +106,7 @@ namespace ImageFormats
     {
       if (!stream.CheckLength(2L))
         return false;
-      byte[] signature = stream.c(2);
+      byte[] signature = stream.ReadBytes(2);
       return (int) signature[0] == 220 && (int) signature[1] == 220;
     }
 

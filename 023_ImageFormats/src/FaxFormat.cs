@@ -66,37 +66,37 @@ namespace ImageFormats
 
 		public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
 		{
-			stream.a(IGByteOrder.LITTLE_ENDIAN);
+			stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			FaxHeader hdr = new FaxHeader();
-			hdr.fh.Id = stream.b9();
-			hdr.fh.FileType = stream.a();
+			hdr.fh.Id = stream.ReadInt32();
+			hdr.fh.FileType = stream.ReadInt16();
 			hdr.fh.Format = stream.ReadByte();
 			hdr.fh.Unused = stream.ReadByte();
-			hdr.fh.Height = stream.b9();
-			hdr.fh.Width = stream.b9();
-			hdr.fh.Res = stream.a();
+			hdr.fh.Height = stream.ReadInt32();
+			hdr.fh.Width = stream.ReadInt32();
+			hdr.fh.Res = stream.ReadInt16();
 			hdr.fh.SwapBits = stream.ReadByte();
 			hdr.fh.SwapByte = stream.ReadByte();
 			hdr.fh.Invert = stream.ReadByte();
 			hdr.fh.Unused2 = stream.ReadByte();
 			hdr.fh.Width *= 8;
-			hdr.a(new ImGearRGBQuad[2]);
-			hdr.a()[0].Red = hdr.a()[0].Green 
-				= hdr.a()[0].Blue = 0;
-			hdr.a()[1].Red = hdr.a()[1].Green 
-				= hdr.a()[1].Blue = 255;
-			hdr.a()[0].Reserved = hdr.a()[1].Reserved = 0; //setting unused Reserved field
+			hdr.Palette = new ImGearRGBQuad[2];
+			hdr.Palette[0].Red = hdr.Palette[0].Green 
+				= hdr.Palette[0].Blue = 0;
+			hdr.Palette[1].Red = hdr.Palette[1].Green 
+				= hdr.Palette[1].Blue = 255;
+			hdr.Palette[0].Reserved = hdr.Palette[1].Reserved = 0; //setting unused Reserved field
 			if (readMetaData)
 			{
-				hdr.a(new ImGearMetadataTree( ImGearMetadataFormats.BW, (int)ImGearMetadataFormats.BW));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_MGLSIG_TAG_ID, (object)hdr.fh.FileType, ImGearNativeDataTypes.UINT8, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_FORMAT_TAG_ID, (object)hdr.fh.Format, ImGearNativeDataTypes.INT8, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_HEIGHT_TAG_ID, (object)hdr.fh.Height, ImGearNativeDataTypes.INT16, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_WIDTH_TAG_ID, (object)hdr.fh.Width, ImGearNativeDataTypes.INT16, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_RES_TAG_ID, (object)hdr.fh.Res, ImGearNativeDataTypes.UINT8, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBIT_TAG_ID, (object)hdr.fh.SwapBits, ImGearNativeDataTypes.INT8, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBYTE_TAG_ID, (object)hdr.fh.SwapByte, ImGearNativeDataTypes.INT8, false));
-				hdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_INVERT_TAG_ID, (object)hdr.fh.Invert, ImGearNativeDataTypes.INT8, false));
+				hdr.Metadata = new ImGearMetadataTree( ImGearMetadataFormats.BW, (int)ImGearMetadataFormats.BW);
+				hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_MGLSIG_TAG_ID, (object)hdr.fh.FileType, ImGearNativeDataTypes.UINT8, false));
+				hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_FORMAT_TAG_ID, (object)hdr.fh.Format, ImGearNativeDataTypes.INT8, false));
+				hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_HEIGHT_TAG_ID, (object)hdr.fh.Height, ImGearNativeDataTypes.INT16, false));
+				hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_WIDTH_TAG_ID, (object)hdr.fh.Width, ImGearNativeDataTypes.INT16, false));
+				hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_RES_TAG_ID, (object)hdr.fh.Res, ImGearNativeDataTypes.UINT8, false));
+				hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBIT_TAG_ID, (object)hdr.fh.SwapBits, ImGearNativeDataTypes.INT8, false));
+				hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_SWAPBYTE_TAG_ID, (object)hdr.fh.SwapByte, ImGearNativeDataTypes.INT8, false));
+				hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.BW, (int)ImGearBWMetadataTags.BW_INVERT_TAG_ID, (object)hdr.fh.Invert, ImGearNativeDataTypes.INT8, false));
 			}
 			return hdr;
 		}
@@ -105,7 +105,7 @@ namespace ImageFormats
 		{
 			ArrayList colorSpaces = new ArrayList();
 			colorSpaces.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
-			ConversionResult pp = SavingParamsBuilder.a(page, colorSpaces, saveOptions, allocateBuffers);
+			ConversionResult pp = RasterConversion.PrepareForSave(page, colorSpaces, saveOptions, allocateBuffers);
 			return pp;
 		}
 
@@ -113,7 +113,7 @@ namespace ImageFormats
 		{
 			if (!stream.CheckLength(4))
 				return false;
-			byte[] tmp = stream.c(4);
+			byte[] tmp = stream.ReadBytes(4);
 			if (tmp[0] == 39 && tmp[1] == 67 && tmp[2] == 49 && tmp[3] == 0)
 				return true;
 			return false;
@@ -135,7 +135,7 @@ namespace ImageFormats
 			Res.XNumerator = Res.YNumerator = Hdr.fh.Res;
 			Res.XDenominator = Res.YDenominator = 1;
 			page.DIB.ImageResolution = Res;
-			page.Metadata.Child = Hdr.a();
+			page.Metadata.Child = Hdr.Metadata;
 			return page;
 		}
 

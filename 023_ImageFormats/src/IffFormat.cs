@@ -56,7 +56,7 @@ namespace ImageFormats
       {
         igPage = new ImGearRasterPage((int) header.Bmhd.wide, (int) header.Bmhd.high, igColorSpace, igBitsPerPixels, false);
         igPage.DIB.ImageResolution = (IImGearResolution) header.Resolution;
-        igPage.Metadata.Child = (ImGearMetadataNode) formatHeader.GetMetadata();
+        igPage.Metadata.Child = (ImGearMetadataNode) formatHeader.Metadata;
       }
       else
         ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "The image has invalid bit count.");
@@ -69,7 +69,7 @@ namespace ImageFormats
       if (!stream.CheckLength(4L))
         return flag;
       bool flag1 = true;
-      stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
+      stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
       switch (stream.ReadInt32())
       {
         case 1179603533:
@@ -98,7 +98,7 @@ namespace ImageFormats
       Codecs.FormatOptions frmtOptions)
     {
       int PageNum1 = PageNum;
-      stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
+      stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
       IffFormat.IffHeader formatHeader = new IffFormat.IffHeader();
       switch (stream.ReadInt32())
       {
@@ -116,20 +116,20 @@ namespace ImageFormats
         ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Image Width or Height is 0.");
       if (ReadMetaData)
       {
-        ((FormatInfoBase) formatHeader).SetMetadata(new ImGearMetadataTree(ImGearMetadataFormats.ImGearIFF, 37));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 0, (object) formatHeader.Bmhd.wide, ImGearNativeDataTypes.INT32, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 1, (object) formatHeader.Bmhd.high, ImGearNativeDataTypes.INT32, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 2, (object) formatHeader.Bmhd.xorg, ImGearNativeDataTypes.INT32, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 3, (object) formatHeader.Bmhd.yorg, ImGearNativeDataTypes.INT32, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 4, (object) formatHeader.Bmhd.planes, ImGearNativeDataTypes.STRING, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 5, (object) formatHeader.Bmhd.mask, ImGearNativeDataTypes.STRING, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 6, (object) formatHeader.Bmhd.compression, ImGearNativeDataTypes.STRING, false));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 11, (object) formatHeader.Bmhd.wTranspColor, ImGearNativeDataTypes.INT32, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 12, (object) formatHeader.Bmhd.bXAspt, ImGearNativeDataTypes.STRING, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 13, (object) formatHeader.Bmhd.bYAspt, ImGearNativeDataTypes.STRING, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 8, (object) formatHeader.Bmhd.pagew, ImGearNativeDataTypes.INT32, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 9, (object) formatHeader.Bmhd.pageh, ImGearNativeDataTypes.INT32, true));
-        ((FormatInfoBase) formatHeader).GetMetadata().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 10, (object) formatHeader.ViewModeChunk.view_mode, ImGearNativeDataTypes.UINT32, true));
+        ((FormatInfoBase) formatHeader).Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearIFF, 37);
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 0, (object) formatHeader.Bmhd.wide, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 1, (object) formatHeader.Bmhd.high, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 2, (object) formatHeader.Bmhd.xorg, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 3, (object) formatHeader.Bmhd.yorg, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 4, (object) formatHeader.Bmhd.planes, ImGearNativeDataTypes.STRING, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 5, (object) formatHeader.Bmhd.mask, ImGearNativeDataTypes.STRING, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 6, (object) formatHeader.Bmhd.compression, ImGearNativeDataTypes.STRING, false));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 11, (object) formatHeader.Bmhd.wTranspColor, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 12, (object) formatHeader.Bmhd.bXAspt, ImGearNativeDataTypes.STRING, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 13, (object) formatHeader.Bmhd.bYAspt, ImGearNativeDataTypes.STRING, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 8, (object) formatHeader.Bmhd.pagew, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 9, (object) formatHeader.Bmhd.pageh, ImGearNativeDataTypes.INT32, true));
+        ((FormatInfoBase) formatHeader).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIFF, 10, (object) formatHeader.ViewModeChunk.view_mode, ImGearNativeDataTypes.UINT32, true));
       }
       formatHeader.Resolution.Units = ImGearResolutionUnits.NO_ABS;
       formatHeader.Resolution.XNumerator = (int) formatHeader.Bmhd.bXAspt;
@@ -142,7 +142,7 @@ namespace ImageFormats
 
     public override int GetPageCount(EndianStream Stream, Codecs.FormatOptions FrmtOptions)
     {
-      Stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
+      Stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
       uint num = (uint) Stream.ReadInt32();
       IffFormat.IffHeader header = new IffFormat.IffHeader();
       int PageNum = (int) short.MaxValue;
@@ -170,11 +170,11 @@ namespace ImageFormats
       ImGearSaveOptions saveOptions,
       Codecs.FormatOptions frmtOptions)
     {
-      using (ConversionResult savingParams = this.CreateSavingParams(page, frmtOptions, compression, saveOptions))
+      using (ConversionResult savingParams = this.GetSavingParams(page, frmtOptions, compression, saveOptions))
       {
         if (savingParams == null)
           ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", 37, (int) compression);
-        stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
+        stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
         long formSizePosition = 0;
         long bodySizePosition = 0;
         IffFormat.IffHeader header = new IffFormat.IffHeader(page);
@@ -197,25 +197,25 @@ namespace ImageFormats
 
     private void DecodeBilevel(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
-      BilevelDib dib = (BilevelDib) page.DIB;
+      RunLengthDib dib = (RunLengthDib) page.DIB;
       int rowBytes = (header.Bmhd.wide + 15 >> 4) * 2;
       byte[] row = new byte[IffFormat.GetStride(((ImGearDIB) dib).Width, 1)];
-      RunBufferDecoder decoder = new RunBufferDecoder();
-      int[] runs = BitLineConverter.CreateRunBuffer(((ImGearDIB) dib).Width);
+      RowDecoder decoder = new ByteOrderRunLengthDecoder(false);
+      int[] runs = PixelStorage.CreateRunBuffer(((ImGearDIB) dib).Width);
       for (int y = 0; y < ((ImGearDIB) dib).Height; ++y)
       {
         if (header.Bmhd.compression == (byte) 1)
           decoder.ReadAndDecodeRow(stream, row, 0, rowBytes);
         else
           row = stream.ReadBytes(rowBytes);
-        BitLineConverter.BitsToRuns(row, 0, runs, ((ImGearDIB) dib).Width);
-        dib.Rows[y] = BitLineConverter.PackRuns(runs);
+        PixelStorage.a(row, 0, runs, ((ImGearDIB) dib).Width);
+        dib.RowRuns[y] = PixelStorage.CompactRow(runs);
       }
     }
 
     private void DecodeNibbles(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
-      RasterDib dib = (RasterDib) page.DIB;
+      ArrayDIB dib = (ArrayDIB) page.DIB;
       int width = ((ImGearDIB) dib).Width;
       int length = IffFormat.GetStride(width, ((ImGearDIB) dib).BitDepth);
       int rowBytes = (header.Bmhd.wide + 15 >> 4) * 2;
@@ -224,7 +224,7 @@ namespace ImageFormats
       int rowLength = rowBytes * planes;
       byte[] row = new byte[rowLength];
       byte[] pixels = new byte[length];
-      RunBufferDecoder decoder = new RunBufferDecoder();
+      RowDecoder decoder = new ByteOrderRunLengthDecoder(false);
       for (int y = 0; y < ((ImGearDIB) dib).Height; ++y)
       {
         if (header.Bmhd.compression == (byte) 1)
@@ -257,7 +257,7 @@ namespace ImageFormats
           bit += 2;
         }
         ImGearArrayRef raster = ((ImGearDIB) dib).GetRaster(y);
-        BitLineConverter.CopyNibbles(target, 0, (byte[]) raster.Content, raster.Offset, ((ImGearDIB) dib).Width);
+        CopyNibbles(target, 0, (byte[]) raster.Content, raster.Offset, ((ImGearDIB) dib).Width);
       }
     }
 
@@ -265,14 +265,14 @@ namespace ImageFormats
 
     private void DecodeIndexed8(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
-      RasterDib dib = (RasterDib) page.DIB;
+      ArrayDIB dib = (ArrayDIB) page.DIB;
       int width = ((ImGearDIB) dib).Width;
       byte[] planeBytes = new byte[8];
       int rowBytes = header.Bmhd.wide + 15 >> 4 << 1;
       int planes = (int) header.Bmhd.planes;
       int rowLength = rowBytes * planes;
       byte[] row = new byte[rowLength];
-      RunBufferDecoder decoder = new RunBufferDecoder();
+      RowDecoder decoder = new ByteOrderRunLengthDecoder(false);
       for (int y = 0; y < ((ImGearDIB) dib).Height; ++y)
       {
         if (header.Bmhd.compression == (byte) 1)
@@ -300,7 +300,7 @@ namespace ImageFormats
 
     private void DecodeHam(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
-      RasterDib dib = (RasterDib) page.DIB;
+      ArrayDIB dib = (ArrayDIB) page.DIB;
       int width = ((ImGearDIB) dib).Width;
       int rowBytes = header.Bmhd.wide + 15 >> 4 << 1;
       int planes = (int) header.Bmhd.planes;
@@ -309,7 +309,7 @@ namespace ImageFormats
       byte[] row = new byte[rowLength];
       byte[] planeBytes = new byte[Math.Max(planes, 6)];
       ImGearRGBQuad[] palette = ((ImGearDIB) dib).Palette;
-      RunBufferDecoder decoder = new RunBufferDecoder();
+      RowDecoder decoder = new ByteOrderRunLengthDecoder(false);
       for (int y = 0; y < ((ImGearDIB) dib).Height; ++y)
       {
         if (header.Bmhd.compression == (byte) 1)
@@ -395,7 +395,7 @@ namespace ImageFormats
 
     private void DecodeTrueColor(ImGearRasterPage page, EndianStream stream, IffFormat.IffHeader header)
     {
-      RasterDib dib = (RasterDib) page.DIB;
+      ArrayDIB dib = (ArrayDIB) page.DIB;
       int width = ((ImGearDIB) dib).Width;
       int bytesPerPlane = (width + 7) / 8;
       int rowBytes = bytesPerPlane + bytesPerPlane % 2;
@@ -406,7 +406,7 @@ namespace ImageFormats
       byte[] row = new byte[rowLength];
       byte[] pixels = new byte[bufferLength];
       byte[] planeBytes = new byte[24];
-      RunBufferDecoder decoder = new RunBufferDecoder();
+      RowDecoder decoder = new ByteOrderRunLengthDecoder(false);
       for (int y = 0; y < ((ImGearDIB) dib).Height; ++y)
       {
         if (header.Bmhd.compression == (byte) 1)
@@ -415,13 +415,13 @@ namespace ImageFormats
           row = stream.ReadBytes(rowLength);
         byte[] target = pixels;
         byte[] source = row;
-        ByteArrayUtil.Fill(target, (byte) 0);
+        Array.Clear(target, 0, target.Length);
         int column = 0;
         int byteIndex = 0;
         int targetOffset = 0;
         while (column < (width + 7) / 8)
         {
-          ByteArrayUtil.Fill(planeBytes, (byte) 0);
+          Array.Clear(planeBytes, 0, planeBytes.Length);
           int plane = 0;
           for (int sourceIndex = 0; plane < planes && plane < 24; ++plane)
           {
@@ -682,7 +682,7 @@ namespace ImageFormats
       }
       else
       {
-        PackBitsRowEncoder encoder = new PackBitsRowEncoder();
+        RleRowEncoder encoder = new RleRowEncoder();
         for (int row = 0; row < rows; ++row)
           encoder.EncodeAndWriteRow(stream, data, row * rowLength, rowLength);
       }
@@ -995,16 +995,16 @@ namespace ImageFormats
               case 1129136464:
                 this.ColorMapChunk.pos = (uint) (stream.Position - 4L);
                 this.ColorMapChunk.length = (uint) stream.ReadInt32();
-                this.SetPalette(new ImGearRGBQuad[(long) (this.ColorMapChunk.length / 3U)]);
+                this.Palette = new ImGearRGBQuad[(long) (this.ColorMapChunk.length / 3U)];
                 int index2 = 0;
                 length = 0U;
                 while (index2 < (int) this.ColorMapChunk.length / 3)
                 {
-                  this.GetPalette()[index2].Red = stream.ReadByte();
+                  this.Palette[index2].Red = stream.ReadByte();
                   ++length;
-                  this.GetPalette()[index2].Green = stream.ReadByte();
+                  this.Palette[index2].Green = stream.ReadByte();
                   ++length;
-                  this.GetPalette()[index2].Blue = stream.ReadByte();
+                  this.Palette[index2].Blue = stream.ReadByte();
                   ++length;
                   ++index2;
                 }

@@ -105,9 +105,9 @@ namespace ImageFormats
 			pairsArray.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 1, 0, null)); 
 			pairsArray.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 4, 0, null));
 			pairsArray.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 8, 0, null));
-			pairsArray.Add(new PixelFormat(ImGearColorSpaceIDs.igcsRGBE, 8, 0, null));
+			pairsArray.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, null));
 
-			return SavingParamsBuilder.Build(page, pairsArray, saveOptions, allocateBuffers);		
+			return RasterConversion.PrepareForSave(page, pairsArray, saveOptions, allocateBuffers);		
 		}
 
 		#region Metadata decoding
@@ -118,13 +118,13 @@ namespace ImageFormats
 			ImGearMetadataNode root = page.Metadata != null ? page.Metadata.Child : null;
 			ImGearMetadataTree info_root = root as ImGearMetadataTree;
 
-			if (info_root != null && info_root.Format == ImGearMetadataFormats.mdfGx && info_root.Tag == PCX_HEADER)
+			if (info_root != null && info_root.Format == ImGearMetadataFormats.ImGearPCX && info_root.Tag == PCX_HEADER)
 			{
 				foreach (ImGearMetadataNode node in info_root.Children)
 				{
 					ImGearMetadataLeaf entry = node as ImGearMetadataLeaf;
 
-					if (entry != null && entry.Format != ImGearMetadataFormats.mdfGx)
+					if (entry != null && entry.Format != ImGearMetadataFormats.ImGearPCX)
 						break;
 				}
 			}
@@ -167,7 +167,7 @@ namespace ImageFormats
 					igStream.WriteBytes(pair);
 				}
 				else
-					igStream.WriteByte(data[offset + start]);
+					igStream.WriteByteValue(data[offset + start]);
 			}
 		}
 
@@ -181,18 +181,18 @@ namespace ImageFormats
 				if (savingParams == null)
 					ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", 12, (int)Compression);
 
-				ImGearRGBQuad[] palette = savingParams.Dib.Palette;
+				ImGearRGBQuad[] palette = savingParams.ColorSpaceAttribs.Palette;
 				WriteHeader(Page, Stream, options, savingParams, ref palette);
 				WritePixels(Page, Stream, options, savingParams);
 
 				if (palette != null && palette.Length == 256)
 				{
-					Stream.WriteByte(12);
+					Stream.WriteByteValue(12);
 					for (int i = 0; i < 256; i++)
 					{
-						Stream.WriteByte(palette[i].Red);
-						Stream.WriteByte(palette[i].Green);
-						Stream.WriteByte(palette[i].Blue);
+						Stream.WriteByteValue(palette[i].Red);
+						Stream.WriteByteValue(palette[i].Green);
+						Stream.WriteByteValue(palette[i].Blue);
 					}
 				}
 			}
@@ -255,7 +255,7 @@ namespace ImageFormats
 			{
 				retVal = new ImGearRGBQuad[256];
 				long oldPst = igStream.Position;
-				igStream.Seek(-768, IGSeekOrigin.igsEnd);
+				igStream.Seek(-768, IGSeekOrigin.END);
 
 				if (igStream.Position < 128)
 				{
@@ -272,7 +272,7 @@ namespace ImageFormats
 					}
 				}
 
-				igStream.Seek(oldPst, IGSeekOrigin.igsBegin);
+				igStream.Seek(oldPst, IGSeekOrigin.BEGIN);
 			}
 
 			return retVal;
@@ -283,54 +283,54 @@ namespace ImageFormats
 			//----------------------------------
 			// info-> page.Metadata
 			//----------------------------------
-			info.SetMetadata(new ImGearMetadataTree(ImGearMetadataFormats.mdfGx, PCX_HEADER));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_MANUFACTURER, info._Header.Manufacturer, ImGearNativeDataTypes.UINT8, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_VERSION, info._Header.Version_info, ImGearNativeDataTypes.UINT8, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_ENCODING, info._Header.Encoding, ImGearNativeDataTypes.UINT8, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_BITSPERPIXEL, info._Header.BitsPerPixel, ImGearNativeDataTypes.UINT8, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_XLEFT, info._Header.XLeft, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_YTOP, info._Header.YTop, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_XRIGHT, info._Header.XRight, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_YBOTTOM, info._Header.YBottom, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_HORZRES, info._Header.HorzRes, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_VERTRES, info._Header.VertRes, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_PALETTE, info._Header.Palette, ImGearNativeDataTypes.UINT8, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_RESERVED1, info._Header.Reserved1, ImGearNativeDataTypes.UINT8, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_NUMBITPLANES, info._Header.NumBitPlanes, ImGearNativeDataTypes.UINT8, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_BYTESPERLINE, info._Header.bytesPerLine, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_PALETTEINFO, info._Header.PaletteInfo, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_PALETTEINFO, info._Header.PaletteInfo, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_HORZSCREENSIZE, info._Header.HorzScreenSize, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_VERTSCREENSIZE, info._Header.VertScreenSize, ImGearNativeDataTypes.INT16, true));
-			info.GetMetadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.mdfGx, PCX_RESERVED2, info._Header.Reserved2, ImGearNativeDataTypes.INT16, true));
+			info.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearPCX, PCX_HEADER);
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_MANUFACTURER, info._Header.Manufacturer, ImGearNativeDataTypes.UINT8, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_VERSION, info._Header.Version_info, ImGearNativeDataTypes.UINT8, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_ENCODING, info._Header.Encoding, ImGearNativeDataTypes.UINT8, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_BITSPERPIXEL, info._Header.BitsPerPixel, ImGearNativeDataTypes.UINT8, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_XLEFT, info._Header.XLeft, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_YTOP, info._Header.YTop, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_XRIGHT, info._Header.XRight, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_YBOTTOM, info._Header.YBottom, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_HORZRES, info._Header.HorzRes, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_VERTRES, info._Header.VertRes, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_PALETTE, info._Header.Palette, ImGearNativeDataTypes.UINT8, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_RESERVED1, info._Header.Reserved1, ImGearNativeDataTypes.UINT8, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_NUMBITPLANES, info._Header.NumBitPlanes, ImGearNativeDataTypes.UINT8, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_BYTESPERLINE, info._Header.bytesPerLine, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_PALETTEINFO, info._Header.PaletteInfo, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_PALETTEINFO, info._Header.PaletteInfo, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_HORZSCREENSIZE, info._Header.HorzScreenSize, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_VERTSCREENSIZE, info._Header.VertScreenSize, ImGearNativeDataTypes.INT16, true));
+			info.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPCX, PCX_RESERVED2, info._Header.Reserved2, ImGearNativeDataTypes.INT16, true));
 		}
 		
 		public override FormatInfoBase DecodeHeader(EndianStream igStream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
 			PcxHeader retVal = new PcxHeader();
 			long oldPst = igStream.Position;
-			retVal.m_streamSize = igStream.Seek(0, IGSeekOrigin.igsEnd);
-			igStream.Seek(oldPst, IGSeekOrigin.igsBegin);
+			retVal.m_streamSize = igStream.Seek(0, IGSeekOrigin.END);
+			igStream.Seek(oldPst, IGSeekOrigin.BEGIN);
 
 			retVal._Header.Manufacturer = igStream.ReadByte();
 			retVal._Header.Version_info = igStream.ReadByte();
 			retVal._Header.Encoding = igStream.ReadByte();
 			retVal._Header.BitsPerPixel = igStream.ReadByte();
-			retVal._Header.XLeft = igStream.ReadShortU();
-			retVal._Header.YTop = igStream.ReadShortU();
-			retVal._Header.XRight = igStream.ReadShortU();
-			retVal._Header.YBottom = igStream.ReadShortU();
-			retVal._Header.HorzRes = igStream.ReadShortU();
-			retVal._Header.VertRes = igStream.ReadShortU();
+			retVal._Header.XLeft = (ushort)igStream.ReadInt16();
+			retVal._Header.YTop = (ushort)igStream.ReadInt16();
+			retVal._Header.XRight = (ushort)igStream.ReadInt16();
+			retVal._Header.YBottom = (ushort)igStream.ReadInt16();
+			retVal._Header.HorzRes = (ushort)igStream.ReadInt16();
+			retVal._Header.VertRes = (ushort)igStream.ReadInt16();
 			byte[] pal = new byte[48];
 			pal = igStream.ReadBytes(48);
 			retVal._Header.Palette = pal;
 			retVal._Header.Reserved1 = igStream.ReadByte();
 			retVal._Header.NumBitPlanes = igStream.ReadByte();
-			retVal._Header.bytesPerLine = igStream.ReadShortU();
-			retVal._Header.PaletteInfo = igStream.ReadShortU();
-			retVal._Header.HorzScreenSize = igStream.ReadShortU();
-			retVal._Header.VertScreenSize = igStream.ReadShortU();
+			retVal._Header.bytesPerLine = (ushort)igStream.ReadInt16();
+			retVal._Header.PaletteInfo = (ushort)igStream.ReadInt16();
+			retVal._Header.HorzScreenSize = (ushort)igStream.ReadInt16();
+			retVal._Header.VertScreenSize = (ushort)igStream.ReadInt16();
 			byte[] res2 = new byte[54];
 			res2 = igStream.ReadBytes(54);
 			retVal._Header.Reserved2 = res2;
@@ -340,7 +340,7 @@ namespace ImageFormats
 				UpdateMetaData(retVal);
 			}
 			
-			retVal.SetPalette(ReadPalette(retVal, igStream));
+			retVal.Palette = ReadPalette(retVal, igStream);
 
 			if ((retVal._Header.BitsPerPixel * retVal._Header.NumBitPlanes) == 0 || ((retVal._Header.XRight - retVal._Header.XLeft + 1) <= 0) || ((retVal._Header.YBottom - retVal._Header.YTop + 1) <= 0))
 				ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT);
@@ -363,13 +363,13 @@ namespace ImageFormats
 				if (rlePacket.Count > blockSize)
 				{
 					i = blockSize;
-					ByteArrayUtil.MemSet(data, 0, i, rlePacket.Value);
+					ArrayResizer.a(data, 0, i, rlePacket.Value);
 					rlePacket.Count -= data.Length;
 				}
 				else
 				{
 					i = rlePacket.Count;
-					ByteArrayUtil.MemSet(data, 0, i, rlePacket.Value);
+					ArrayResizer.a(data, 0, i, rlePacket.Value);
 					rlePacket.Count = 0;
 				}
 
@@ -395,7 +395,7 @@ namespace ImageFormats
 						Byte = (byte)(data.Length - i);
 					}
 
-					ByteArrayUtil.MemSet(data, i, Byte, ValueB);
+					ArrayResizer.a(data, i, Byte, ValueB);
 					i += Byte;
 				}
 				else
@@ -410,7 +410,7 @@ namespace ImageFormats
 	
 		private void ReadRGB(ImGearRasterPage page, EndianStream igStream, PcxHeader UniHdr)
 		{
-			RasterDib dib = (RasterDib)page.DIB;
+			ArrayDIB dib = (ArrayDIB)page.DIB;
 			byte[] rgb = null;
 
 			RLE_INFO rlePacket;
@@ -452,7 +452,7 @@ namespace ImageFormats
 
 		private void ReadGray(ImGearRasterPage page, EndianStream igStream, PcxHeader UniHdr)
 		{
-			RasterDib dib = (RasterDib)page.DIB;
+			ArrayDIB dib = (ArrayDIB)page.DIB;
 			byte[] raster = new byte[UniHdr._Header.bytesPerLine];
 			RLE_INFO rlePacket;
 			rlePacket.Value = 0;
@@ -490,7 +490,7 @@ namespace ImageFormats
 
 		private void Read16(ImGearRasterPage page, EndianStream igStream, PcxHeader UniHdr)
 		{
-			RasterDib dib = (RasterDib)page.DIB;
+			ArrayDIB dib = (ArrayDIB)page.DIB;
 			int width = UniHdr._Header.bytesPerLine * UniHdr._Header.NumBitPlanes;
 			
 			byte[] raster = new byte[width];
@@ -566,20 +566,20 @@ namespace ImageFormats
 
 		private void ReadBi(ImGearRasterPage page, EndianStream igStream, PcxHeader UniHdr)
 		{
-			BilevelDib dib = (BilevelDib)page.DIB;
+			RunLengthDib dib = (RunLengthDib)page.DIB;
 			int length = Math.Max(CALC_ROW_WIDTH(dib.Width, 1), UniHdr._Header.bytesPerLine);
 			byte[] raster = new byte[length];
 			RLE_INFO rlePacket;
 			rlePacket.Value = 0;
 			rlePacket.Count = 0;
-			int[] bl = BitLineConverter.GrowBits(dib.Width);
+			int[] bl = PixelStorage.CreateRowBuffer(dib.Width);
 
 			for (int i = 0; i < dib.Height; i++)
 			{
 				DecodeBlock(igStream, raster, UniHdr._Header.bytesPerLine, ref rlePacket, UniHdr.m_streamSize);
 
-				BitLineConverter.ByteBltBack(raster, 0, bl, dib.Width);
-				dib.m_bits[i] = BitLineConverter.GrabBits(bl);
+				PixelStorage.a(raster, 0, bl, dib.Width);
+				dib.RowRuns[i] = PixelStorage.CompactRow(bl);
 			}
 		}
 
@@ -606,11 +606,11 @@ namespace ImageFormats
 				return false;
 			}
 
-			igStream.SetByteOrder(IGByteOrder.ByteOrder_N);
+			igStream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
 			byte buff1 = igStream.ReadByte();
 			byte buff2 = igStream.ReadByte();
 			byte buff3 = igStream.ReadByte();
-			igStream.Seek(0, IGSeekOrigin.igsBegin);
+			igStream.Seek(0, IGSeekOrigin.BEGIN);
 
 			if (buff1 == 0x0A && buff2 < 6 && (buff3 == 1 || buff3 == 0))
 			{
@@ -665,13 +665,13 @@ namespace ImageFormats
 				case 24:
 					bpc = new int[3]{8, 8, 8};
 					retVal = new ImGearRasterPage(ras_info._Header.XRight - ras_info._Header.XLeft + 1, ras_info._Header.YBottom - ras_info._Header.YTop + 1, 
-						new ImGearColorSpace(ImGearColorSpaceIDs.igcsRGBE), bpc, false);
+						new ImGearColorSpace(ImGearColorSpaceIDs.RGB), bpc, false);
 				
 					break;
 			}
 			
 			retVal.DIB.ImageResolution = res;
-			retVal.Metadata.Child = ras_info.GetMetadata();
+			retVal.Metadata.Child = ras_info.Metadata;
 			return retVal;
 		}
 	}

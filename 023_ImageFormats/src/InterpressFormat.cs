@@ -8,7 +8,7 @@ using Codecs;
 namespace ImageFormats
 {
 	// Interpress ImgFormat
-	internal class InterpressFormat : RasterFormatBase
+	internal partial class InterpressFormat : RasterFormatBase
 	{
 		public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
 		{
@@ -28,11 +28,11 @@ namespace ImageFormats
 			ImageType[0] = 1; // CIBitLevel1
 
 			ImGearRasterPage igPage = null;		
-			igPage = new ImGearRasterPage(hdr.Width, hdr.Height, new ImGearColorSpace(ImGearColorSpaceIDs.ColorSpaceBlack), ImageType, false);
+			igPage = new ImGearRasterPage(hdr.Width, hdr.Height, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), ImageType, false);
 			igPage.DIB.ImageResolution = hdr.Resolution;
 
 			// Set metadata tree. Metadata was set in DecodeHeader
-			igPage.Metadata.Child = hdr.a();
+			igPage.Metadata.Child = hdr.Metadata;
 			return igPage;
 		}
 
@@ -44,8 +44,8 @@ namespace ImageFormats
 
 			// The file must begin with one of two exact 36-character identification strings, each
 			// ending in a space.
-			byte[] buff = stream.c(36);
-			String formatHeader = AsciiConverter.a(36, buff, 0);
+			byte[] buff = stream.ReadBytes(36);
+			String formatHeader = TextCodec.GetDefaultString(36, buff, 0);
 			if(String.Compare(formatHeader, "Interpress/Xerox/1.0/ImgFormat/1.00 ") == 0 /*standart ver 1.0*/ 
 				|| String.Compare(formatHeader, "Interpress/Xerox/2.0/ImgFormat/2.00 ") == 0 /*standart ver 2.0*/)
 			{
@@ -60,7 +60,7 @@ namespace ImageFormats
 			InterpressHeader hdr = new InterpressHeader();
 			hdr.ReadHeader(stream);
 			if(ReadMetaData)
-				hdr.a(new ImGearMetadataTree(ImGearMetadataFormats.MetadataFormatXpMetadata, (int) ImGearMetadataFormats.MetadataFormatXpMetadata));
+				hdr.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearINTERPRESS, (int) ImGearMetadataFormats.ImGearINTERPRESS);
 			
 			return hdr;
 		}
@@ -81,11 +81,11 @@ namespace ImageFormats
 		{
 			// The base converter is expected to return null here, so saving always fails with
 			// CannotSaveImage.
-			using(ConversionResult rasterFormatConvertor = base.a(page, frmtOptions, compression, saveOptions))
+			using(ConversionResult rasterFormatConvertor = base.GetSavingParams(page, frmtOptions, compression, saveOptions))
 			{
 				if (rasterFormatConvertor == null)
 					ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT, "The image is incompatible with the output format and/or compression.", 
-						(int) ImGearFormats.FormatXIpheader, (int) compression);
+						(int) ImGearFormats.INTERPRESS, (int) compression);
 			}
 		}
 
@@ -106,7 +106,7 @@ namespace ImageFormats
 		public override void DecodePixels(ImGearRasterPage igPage, EndianStream stream, FormatInfoBase UniHdr)
 		{
 			InterpressHeader hdr = (InterpressHeader) UniHdr;
-			BilevelDib bitmap = (BilevelDib) igPage.DIB;
+			RunLengthDib bitmap = (RunLengthDib) igPage.DIB;
 			int compMode = 0; // pixels compression mode
 			int seqBit = 0;
 			int nextCode;
@@ -121,9 +121,9 @@ namespace ImageFormats
 			// example, a width of 100 gives 128 bits, which is 16 bytes.
 			int inWidth = (int)(bitmap.Width + 31 & ~31) >> 3;
 
-			int[] codeArray = BitLineConverter.b(bitmap.Width);
+			int[] codeArray = PixelStorage.b(bitmap.Width);
 			byte[] rCurArray = new byte[inWidth];
-			byte[] header = stream.c(12);
+			byte[] header = stream.ReadBytes(12);
 			int width = (header[4] << 8) + header[5];
 			int height = (header[6] << 8) + header[7];
 			int lineLength = (header[8] << 8) + header[9];
@@ -272,7 +272,7 @@ namespace ImageFormats
 							ImGearException.ThrowError(ImGearErrorCodes.CANT_READ_PIXELS, "Invalid pixel data.");
 						}
 
-						ByteArrayUtil.a(rCur, colNumber, compMode, 0x00);
+						ArrayResizer.a(rCur, colNumber, compMode, 0x00);
 						colNumber += compMode;
 
 						// Output sequence
@@ -284,7 +284,7 @@ namespace ImageFormats
 					} // End processing pixels
 
 
-					ByteArrayUtil.a(rCur, colNumber, lineLength - colNumber, 0x00);
+					ArrayResizer.a(rCur, colNumber, lineLength - colNumber, 0x00);
 				}
 
 
@@ -313,7 +313,7 @@ namespace ImageFormats
 				// Add new line to buffer
 				Array.Copy(rCur, 0, rPrev, 0, lineLength);
 
-				ByteArrayUtil.a(rCurArray , 0x00);
+				Array.Clear(rCurArray, 0, rCurArray.Length);
 				// Packing stops at the smaller of lineLength and the padded row buffer, so a long
 				// line is cut off at the padded page width.
 				for (colNumber = 0; colNumber < Math.Min(lineLength, rCurArray.Length * 8); colNumber++)
@@ -321,8 +321,8 @@ namespace ImageFormats
 					rCurArray[colNumber / 8] |= (byte) ((rCur[colNumber] << (int) (7-colNumber%8))) ;
 				}
 
-				BitLineConverter.a(rCurArray, 0, codeArray, bitmap.Width);
-				bitmap.a[rowNumber] = BitLineConverter.b(codeArray); //write line
+				PixelStorage.a(rCurArray, 0, codeArray, bitmap.Width);
+				bitmap.RowRuns[rowNumber] = PixelStorage.CompactRow(codeArray); //write line
 			
 
 			} // Output end block		
@@ -342,26 +342,26 @@ namespace ImageFormats
 			}
 			public void ReadHeader(EndianStream stream)
 			{
-				stream.a(IGByteOrder.BIG_ENDIAN);
+				stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 				stream.Seek(474, IGSeekOrigin.BEGIN);
 				// Height, width and resolution are read as big-endian 16-bit values at fixed file
 				// offsets. Width and height come from separate offsets, with height read first.
-				this.Height = stream.a();
+				this.Height = stream.ReadInt16();
 				stream.Seek(478, IGSeekOrigin.BEGIN);
-				Width = stream.a();
+				Width = stream.ReadInt16();
 				stream.Seek(496, IGSeekOrigin.BEGIN);
-				Resolution.YNumerator = Resolution.XNumerator = stream.a();
-				Resolution.YDenominator = Resolution.XDenominator = stream.a();
+				Resolution.YNumerator = Resolution.XNumerator = stream.ReadInt16();
+				Resolution.YDenominator = Resolution.XDenominator = stream.ReadInt16();
 				stream.Seek(502, IGSeekOrigin.BEGIN);
-				base.a(new ImGearRGBQuad[2]);
+				Palette = new ImGearRGBQuad[2];
 				// Palette index 0 is white and index 1 is black.
-				base.a()[0].Red = base.a()[0].Green = base.a()[0].Blue = 0xff;
-				base.a()[1].Red = base.a()[1].Green = base.a()[1].Blue = 0x00;
+				Palette[0].Red = Palette[0].Green = Palette[0].Blue = 0xff;
+				Palette[1].Red = Palette[1].Green = Palette[1].Blue = 0x00;
 			}
 
 			public override ImGearCompressions CommonCompression
 			{
-				get { return ImGearCompressions.IG_COMPRESSION_IPHEADER;}
+				get { return ImGearCompressions.INTERPRESS;}
 			}
 		}
 

@@ -9,7 +9,7 @@ namespace ImageFormats
 	/// <summary>
 	/// both IOCA and MODCA codecs
 	/// </summary>
-	internal class IocaCodec : RasterFormatBase
+	internal partial class IocaCodec : RasterFormatBase
 	{
 
 		public IocaCodec()
@@ -57,7 +57,7 @@ namespace ImageFormats
 						// IMAGEDATA marker (code byte, code, 16-bit length), so the segment stream
 						// starts at the segment header.
 						stream.Seek(-4, IGSeekOrigin.CURRENT);
-						ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false, GetDefaultBufferSize());
+						ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Position, false, GetDefaultBufferSize());
 
 						{
 							fax.DecodeG31d(mstream, 0, dib, hdr.fh.Height, 0, false, false, false);
@@ -70,7 +70,7 @@ namespace ImageFormats
 					// Same four-byte rewind as the T4 1D case, so the segment stream sees the
 					// IMAGEDATA header.
 					stream.Seek(-4, IGSeekOrigin.CURRENT);
-					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false, GetDefaultBufferSize());
+					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Position, false, GetDefaultBufferSize());
 
 					{
 						fax.DecodeG32d(mstream, 0, dib, hdr.fh.Height, 0);
@@ -82,7 +82,7 @@ namespace ImageFormats
 					FaxDecoder fax = new FaxDecoder(hdr.fh.BitOrder == 1 ? true : false, false);
 					// Same four-byte rewind as the T4 1D case.
 					stream.Seek(-4, IGSeekOrigin.CURRENT);
-					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false,
+					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Position, false,
 						65535
 						);
 
@@ -99,7 +99,7 @@ namespace ImageFormats
 					FaxDecoder fax = new FaxDecoder(hdr.fh.BitOrder == 1 ?  true : false, false);
 					// Same four-byte rewind as the T4 1D case.
 					stream.Seek(-4, IGSeekOrigin.CURRENT);
-					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false, 8188
+					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Position, false, 8188
 						);
 
 					{
@@ -114,7 +114,7 @@ namespace ImageFormats
 					// the length stored by the extended IMAGEDATA marker rather than a fixed
 					// buffer size.
 					stream.Seek(-4, IGSeekOrigin.CURRENT);
-					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Offset, false, hdr.fh.FirstIOCASegmentSize);
+					ModcaSegmentWriteStream mstream = new ModcaSegmentWriteStream(stream.BaseIO, stream.Position, false, hdr.fh.FirstIOCASegmentSize);
 
 					{
 						fax.DecodeUncompressed(mstream, 0, dib, hdr.fh.Height, 0);
@@ -149,7 +149,7 @@ namespace ImageFormats
 
 			ushort firstSegSize=0;
 			// Header integers in this format are read as little-endian (Intel order) from here on.
-			stream.SetByteOrder(IGByteOrder.Intel);
+			stream.ByteOrder = IGByteOrder.Intel;
 
 			IocaHeader res = new IocaHeader();
 
@@ -169,7 +169,7 @@ namespace ImageFormats
 					beginCode = (ICAMarkers)paramLen;
 					// Only the last extended marker's length survives. IMAGEDATA copies it into
 					// FirstIOCASegmentSize.
-					firstSegSize = (ushort)stream.ReadUInt16();
+					firstSegSize = (ushort)stream.ReadInt16();
 				}
 
 				switch (beginCode)
@@ -184,8 +184,8 @@ namespace ImageFormats
 					// height. The writer emits the same layout after 0x94 0x09.
 					case ICAMarkers.IMAGESIZE:		
 						res.fh.SizeUnits = stream.ReadByte();
-						res.fh.XRes = stream.ReadUInt16();
-						res.fh.YRes = stream.ReadUInt16();
+						res.fh.XRes = (ushort)stream.ReadInt16();
+						res.fh.YRes = (ushort)stream.ReadInt16();
 						// Unit byte 0 maps to horizontal inches, 1 to vertical inches, and
 						// anything else leaves the units undefined. The resolution is kept as a
 						// fraction over 1, for example 300 becomes 300/1.
@@ -194,8 +194,8 @@ namespace ImageFormats
 						res.fh.Res.XDenominator = 1;
 						res.fh.Res.YNumerator = (int)res.fh.YRes;
 						res.fh.Res.YDenominator = 1;
-						res.fh.Width = (ushort)stream.ReadUInt16();
-						res.fh.Height = (ushort)stream.ReadUInt16();
+						res.fh.Width = (ushort)stream.ReadInt16();
+						res.fh.Height = (ushort)stream.ReadInt16();
 						break;
 					case ICAMarkers.IMAGEDATA:
 						res.fh.FirstIOCASegmentSize = firstSegSize;
@@ -241,10 +241,10 @@ namespace ImageFormats
 		{
 			IocaHeader res = ParseHeader(stream);
 			// A two-entry palette for the bilevel page: index 0 is black and index 1 is white.
-			res.ColorData = new ImGearRGBQuad[2]; 
-			res.ColorData[0].Red = res.ColorData[0].Green = res.ColorData[0].Blue = 0;
-			res.ColorData[1].Red = res.ColorData[1].Green = res.ColorData[1].Blue = 255;
-			res.ColorData[0].Reserved = res.ColorData[1].Reserved = 0;
+			res.Palette = new ImGearRGBQuad[2]; 
+			res.Palette[0].Red = res.Palette[0].Green = res.Palette[0].Blue = 0;
+			res.Palette[1].Red = res.Palette[1].Green = res.Palette[1].Blue = 255;
+			res.Palette[0].Reserved = res.Palette[1].Reserved = 0;
 
 
 			if (readMetaData)
@@ -252,16 +252,16 @@ namespace ImageFormats
 				// Metadata tags 1001 to 1009 carry the parsed header fields. They are added only
 				// when the caller asks for metadata; otherwise MetadataTree stays unset and
 				// CreatePage attaches that unset value.
-				res.MetadataTree = new ImGearMetadataTree(ImGearMetadataFormats.IOCA,6);
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1001, res.fh.Width, ImGearNativeDataTypes.UINT16, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1002, res.fh.Height, ImGearNativeDataTypes.UINT16, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1003, res.fh.IdeSize, ImGearNativeDataTypes.UINT16, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1004, res.fh.XRes, ImGearNativeDataTypes.UINT16, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1005, res.fh.YRes, ImGearNativeDataTypes.UINT16, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1006, res.fh.BitOrder, ImGearNativeDataTypes.UINT8, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1007, res.fh.SizeUnits, ImGearNativeDataTypes.UINT8, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1008, res.fh.CompressionType, ImGearNativeDataTypes.UINT8, false));
-				res.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IOCA, 1009, res.fh.FillOrder, ImGearNativeDataTypes.UINT16, false));
+				res.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearICA,6);
+				res.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearICA, 1001, res.fh.Width, ImGearNativeDataTypes.UINT16, false));
+				res.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearICA, 1002, res.fh.Height, ImGearNativeDataTypes.UINT16, false));
+				res.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearICA, 1003, res.fh.IdeSize, ImGearNativeDataTypes.UINT16, false));
+				res.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearICA, 1004, res.fh.XRes, ImGearNativeDataTypes.UINT16, false));
+				res.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearICA, 1005, res.fh.YRes, ImGearNativeDataTypes.UINT16, false));
+				res.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearICA, 1006, res.fh.BitOrder, ImGearNativeDataTypes.UINT8, false));
+				res.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearICA, 1007, res.fh.SizeUnits, ImGearNativeDataTypes.UINT8, false));
+				res.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearICA, 1008, res.fh.CompressionType, ImGearNativeDataTypes.UINT8, false));
+				res.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearICA, 1009, res.fh.FillOrder, ImGearNativeDataTypes.UINT16, false));
 				
 			}
 
@@ -327,7 +327,7 @@ namespace ImageFormats
 			
 			page.DIB.ImageResolution = UIHeader.fh.Res;
 
-			page.Metadata.Child = header.MetadataTree;
+			page.Metadata.Child = header.Metadata;
 
 			return page;
 		}
@@ -345,17 +345,17 @@ namespace ImageFormats
 			ImGearCompressions compression)
 		{
 			//segment info
-			stream.WriteByte ((byte)0x70);
-			stream.WriteByte ((byte)0x00);
+			stream.WriteByteValue ((byte)0x70);
+			stream.WriteByteValue ((byte)0x00);
 			//StartOfSegment
-			stream.WriteByte ((byte)0x91);
-			stream.WriteByte ((byte)0x01);
-			stream.WriteByte ((byte)0xff);
+			stream.WriteByteValue ((byte)0x91);
+			stream.WriteByteValue ((byte)0x01);
+			stream.WriteByteValue ((byte)0xff);
 
 			//Image Size Parameters Self Defining Field
-			stream.WriteByte ((byte)0x94);
+			stream.WriteByteValue ((byte)0x94);
 			// Length 9 covers the unit byte plus four 16-bit values written below.
-			stream.WriteByte ((byte)0x09);
+			stream.WriteByteValue ((byte)0x09);
 
 
 			{
@@ -365,7 +365,7 @@ namespace ImageFormats
 				// This mirrors the reader's unit byte. Vertical-inch-style units are written as 1
 				// and horizontal-inch-style units as 0, after converting the resolution to match.
 				// Other units are written as 2 and left unconverted.
-				if ((res.Units == ImGearResolutionUnits.irsDotPerMillimeter)|| 
+				if ((res.Units == ImGearResolutionUnits.METERS)|| 
 					(res.Units == ImGearResolutionUnits.INCHES) ||
 					(res.Units == ImGearResolutionUnits.INCHES))
 				{
@@ -383,7 +383,7 @@ namespace ImageFormats
 					sizeUnits = 2;
 				}
 
-				stream.WriteByte(sizeUnits);
+				stream.WriteByteValue(sizeUnits);
 				// Integer division truncates, and the cast to ushort wraps large values. For
 				// example, 600/2 is written as 300.
 				stream.WriteUInt16((ushort)(res.XNumerator / res.XDenominator));
@@ -405,25 +405,21 @@ namespace ImageFormats
 					case ImGearCompressions.CCITT_G4:
 						iocaCompression = 0x82;
 						break;
-					case ImGearCompressions.IG_COMPRESSION_CCITT:
+					case ImGearCompressions.IBM_MMR:
 						iocaCompression = 0x01;
-						break;
-					case ImGearCompressions.CCITT_G3:
-						break;
-					case ImGearCompressions.CCITT_G4:
 						break;
 				}
 
 				// Image encoding parameter with length 2: compression code, then record id.
-				stream.WriteByte((byte)0x95);
-				stream.WriteByte((byte)0x02);
-				stream.WriteByte(iocaCompression);
-				stream.WriteByte((byte)0x1); //Compression Record ID
+				stream.WriteByteValue((byte)0x95);
+				stream.WriteByteValue((byte)0x02);
+				stream.WriteByteValue(iocaCompression);
+				stream.WriteByteValue((byte)0x1); //Compression Record ID
 				
 				// Writes a one-byte value of 1, which the reader would read back as BitOrder 1.
-				stream.WriteByte((byte)0x96); //Bit- and Fill-Order Parameter SDF
-				stream.WriteByte((byte)0x01);
-				stream.WriteByte((byte)0x01);//either bit or fill order will be 1
+				stream.WriteByteValue((byte)0x96); //Bit- and Fill-Order Parameter SDF
+				stream.WriteByteValue((byte)0x01);
+				stream.WriteByteValue((byte)0x01);//either bit or fill order will be 1
 			}
 		}
 
@@ -431,7 +427,7 @@ namespace ImageFormats
 
 		#region  private structs
 
-		public class IocaHeader : FormatInfoBase
+		public partial class IocaHeader : FormatInfoBase
 		{
 			/// <summary>
 			/// Maps the raw header compression code to the library's compression enum. Unlisted
@@ -444,7 +440,7 @@ namespace ImageFormats
 					switch (fh.CompressionType)
 					{
 						case 0x1:
-							res = ImGearCompressions.IG_COMPRESSION_CCITT;
+							res = ImGearCompressions.IBM_MMR;
 							break;
 						case 0x3:
 							res = ImGearCompressions.CCITT_G3;
@@ -453,10 +449,10 @@ namespace ImageFormats
 							res = ImGearCompressions.PACKED_BITS;
 							break;
 						case 0x8:
-							res = ImGearCompressions.IG_COMPRESSION_ARITHMETIC;
+							res = ImGearCompressions.ABIC;
 							break;
 						case 0xa:
-							res = ImGearCompressions.IG_COMPRESSION_GRAY_ARITHMETIC;
+							res = ImGearCompressions.ABIC_GRAY;
 							break;
 						case 0xb:
 							res = ImGearCompressions.CCITT_G3;

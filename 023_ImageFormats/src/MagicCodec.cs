@@ -37,7 +37,7 @@ internal partial class MagicCodec : RasterFormatBase
 		Stream.Seek(4L, ImageGear.Core.IGSeekOrigin.BEGIN);
 		for (int i = 0; i < 1024; i++)
 		{
-			if ((uint)Stream.b9() <= 0u)
+			if ((uint)Stream.ReadInt32() <= 0u)
 			{
 				break;
 			}
@@ -68,7 +68,7 @@ internal partial class MagicCodec : RasterFormatBase
 				// walk the existing offset table; num ends as the count of nonzero entries.
 				for (num = 0; num < 1024; num++)
 				{
-					index.Offsets[num] = (uint)astream.b9();
+					index.Offsets[num] = (uint)astream.ReadInt32();
 					if (index.Offsets[num] == 0)
 					{
 						break;
@@ -77,7 +77,7 @@ internal partial class MagicCodec : RasterFormatBase
 			}
 			catch (System.IO.EndOfStreamException)
 			{
-				ImageGear.Core.ImGearWarning.a(ImageGear.Core.ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "Unexpected end of stream.");
+				ImageGear.Core.ImGearWarning.Warning(ImageGear.Core.ImGearErrorCodes.DATA_STREAM_INCOMPLETE, "Unexpected end of stream.");
 			}
 		}
 		index.Magic = 987654321u;
@@ -99,10 +99,10 @@ internal partial class MagicCodec : RasterFormatBase
 		// The whole table is rewritten from the start, including entries loaded from the existing
 		// file, so earlier pages keep their offsets.
 		astream.Seek(0L, ImageGear.Core.IGSeekOrigin.BEGIN);
-		astream.be((int)index.Magic);
+		astream.WriteInt32((int)index.Magic);
 		for (num = 0; num < 1024; num++)
 		{
-			astream.x(index.Offsets[num]);
+			astream.WriteUInt32(index.Offsets[num]);
 		}
 		// Appended page data must follow the existing content, so the position returns to the end
 		// after the header rewrite.
@@ -117,7 +117,7 @@ internal partial class MagicCodec : RasterFormatBase
 		_ = Page.DIB;
 		// The table is little-endian; the byte order must be set before WritePageTable reads or
 		// writes offsets.
-		Stream.a(ImageGear.Core.IGByteOrder.LITTLE_ENDIAN);
+		Stream.ByteOrder = ImageGear.Core.IGByteOrder.LITTLE_ENDIAN;
 		WritePageTable(Page, Stream, SaveMode);
 		PcxCodec pcx = new PcxCodec();
 		pcx.WritePage(Page, Stream, PageNum, Compression, SaveMode, saveOptions, null);
@@ -127,7 +127,7 @@ internal partial class MagicCodec : RasterFormatBase
 	{
 		PageIndex index = new PageIndex();
 		igStream.Seek(0L, ImageGear.Core.IGSeekOrigin.BEGIN);
-		index.Magic = (uint)igStream.b9();
+		index.Magic = (uint)igStream.ReadInt32();
 		index.PageCount = 0;
 		for (int i = 0; i < 1024; i++)
 		{
@@ -136,7 +136,7 @@ internal partial class MagicCodec : RasterFormatBase
 		int num = default(int);
 		for (num = 0; num < 1024; num++)
 		{
-			index.Offsets[num] = (uint)igStream.b9();
+			index.Offsets[num] = (uint)igStream.ReadInt32();
 			if (index.Offsets[num] <= 0)
 			{
 				break;
@@ -175,14 +175,14 @@ internal partial class MagicCodec : RasterFormatBase
 
 	public override bool CanBeDetected(EndianStream igStream)
 	{
-		igStream.a(ImageGear.Core.IGByteOrder.LITTLE_ENDIAN);
+		igStream.ByteOrder = ImageGear.Core.IGByteOrder.LITTLE_ENDIAN;
 		igStream.Seek(0L, ImageGear.Core.IGSeekOrigin.BEGIN);
 		// Files shorter than 4 bytes cannot hold the magic and are rejected before reading.
 		if (!igStream.CheckLength(4L))
 		{
 			return false;
 		}
-		uint num = (uint)igStream.b9();
+		uint num = (uint)igStream.ReadInt32();
 		if (num == 987654321)
 		{
 			return true;
@@ -201,7 +201,7 @@ internal partial class MagicCodec : RasterFormatBase
 		PageIndex index = (PageIndex)formatHeader;
 		ImageGear.Core.ImGearRasterPage result = null;
 		result = index.Codec.CreatePage(index.Header);
-		index.a(index.Header.a());
+		index.Metadata = index.Header.Metadata;
 		return result;
 	}
 
@@ -215,17 +215,17 @@ internal partial class MagicCodec : RasterFormatBase
 		}
 	}
 
-	private class MetadataHeader : PageCollectionBase
+	private partial class MetadataHeader : PageCollectionBase
 	{
 		public void ReadMetadata(EndianStream e)
 		{
-			e.a(ImageGear.Core.IGByteOrder.LITTLE_ENDIAN);
+			e.ByteOrder = ImageGear.Core.IGByteOrder.LITTLE_ENDIAN;
 			e.Seek(0L, ImageGear.Core.IGSeekOrigin.BEGIN);
-			this.a = (uint)e.b9();
+			this.a = (uint)e.ReadInt32();
 			int[] array = new int[1024];
 			for (og = 0u; og < 1024; og++)
 			{
-				array[og] = e.b9();
+				array[og] = e.ReadInt32();
 				if (array[og] <= 0)
 				{
 					break;
@@ -233,16 +233,16 @@ internal partial class MagicCodec : RasterFormatBase
 			}
 			// Only the offsets before the first zero are kept; og counts them, and reaches 1024
 			// when the table is full.
-			base.a = new int[og];
-			for (int i = 0; i < cb(); i++)
+			base.pageOffsets = new int[og];
+			for (int i = 0; i < PageCount; i++)
 			{
-				base.a[i] = array[i];
+				base.pageOffsets[i] = array[i];
 			}
-			base.a(new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.UserData, 4));
+			base.Metadata = new ImageGear.Core.ImGearMetadataTree(ImageGear.Formats.ImGearMetadataFormats.UserData, 4);
 			// Tag 500 holds the magic and tag 501 the full 1024-slot offset array, including
 			// trailing zeros.
-			base.a().Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.UserData, 500, this.a, ImageGear.Formats.ImGearNativeDataTypes.UINT32, setRawData: true));
-			base.a().Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.UserData, 501, array, ImageGear.Formats.ImGearNativeDataTypes.UINT32, setRawData: true));
+			base.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.UserData, 500, this.a, ImageGear.Formats.ImGearNativeDataTypes.UINT32, ignoredOnSave: true));
+			base.Metadata.Children.Add(new ImageGear.Core.ImGearMetadataLeaf(ImageGear.Formats.ImGearMetadataFormats.UserData, 501, array, ImageGear.Formats.ImGearNativeDataTypes.UINT32, ignoredOnSave: true));
 		}
 	}
 

@@ -23,7 +23,7 @@ namespace ImageFormats
             {
                 System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
                 stream.Seek(0L, IGSeekOrigin.BEGIN);
-                stream.a(IGByteOrder.BIG_ENDIAN);
+                stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
                 ModcaPageHeader pageHeader = new ModcaPageHeader();
                 MODCAMarkers marker;
                 ushort segmentLength;
@@ -31,9 +31,9 @@ namespace ImageFormats
                 {
                     while (true)
                     {
-                        segmentLength = (ushort)stream.a();
-                        marker = (MODCAMarkers)stream.b9();
-                        stream.a();
+                        segmentLength = (ushort)stream.ReadInt16();
+                        marker = (MODCAMarkers)stream.ReadInt32();
+                        stream.ReadInt16();
                         if (segmentLength < 8)
                         {
                             break;
@@ -52,17 +52,17 @@ namespace ImageFormats
                 catch (System.IO.EndOfStreamException)
                 {
                 }
-                this.a = new int[arrayList.Count];
+                this.pageOffsets = new int[arrayList.Count];
                 for (int i = 0; i < arrayList.Count; i++)
                 {
-                    this.a[i] = (int)arrayList[i];
+                    this.pageOffsets[i] = (int)arrayList[i];
                 }
                 stream.Seek(0L, IGSeekOrigin.BEGIN);
             }
 
             public void GetMetadata()
             {
-                base.a(new ImGearMetadataTree(ImGearMetadataFormats.MODCAIOCA, 6));
+                base.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearMODCA, 6);
             }
         }
 
@@ -78,15 +78,15 @@ namespace ImageFormats
         public override int GetPageCount(EndianStream stream, Codecs.FormatOptions frmtOptions)
         {
             int pageCount = 0;
-            stream.a(IGByteOrder.BIG_ENDIAN);
+            stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
             ModcaPageHeader header = new ModcaPageHeader();
             try
             {
                 while (true)
                 {
-                    ushort segmentLength = (ushort)stream.a();
-                    MODCAMarkers marker = (MODCAMarkers)stream.b9();
-                    stream.a();
+                    ushort segmentLength = (ushort)stream.ReadInt16();
+                    MODCAMarkers marker = (MODCAMarkers)stream.ReadInt32();
+                    stream.ReadInt16();
                     if (segmentLength < 8)
                     {
                         break;
@@ -119,7 +119,7 @@ namespace ImageFormats
                 {
                     FaxDecoder decoder = new FaxDecoder(obj.fh.BitOrder == 1, false);
                     stream.Seek(-4L, IGSeekOrigin.CURRENT);
-                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
+                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.Position, false, 65535, obj.fh.FirstMODCASegmentSize);
                     decoder.DecodeG31d(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0, false, false, false);
                     break;
                 }
@@ -127,7 +127,7 @@ namespace ImageFormats
                 {
                     FaxDecoder decoder = new FaxDecoder(obj.fh.BitOrder == 1, false);
                     stream.Seek(-4L, IGSeekOrigin.CURRENT);
-                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
+                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.Position, false, 65535, obj.fh.FirstMODCASegmentSize);
                     decoder.DecodeG32d(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0);
                     break;
                 }
@@ -136,7 +136,7 @@ namespace ImageFormats
                     bool flag = ((obj.IOCAHeader.fh.FillOrder != 1) ? true : false);
                     FaxDecoder decoder = new FaxDecoder(flag, false);
                     stream.Seek(-4L, IGSeekOrigin.CURRENT);
-                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
+                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.Position, false, 65535, obj.fh.FirstMODCASegmentSize);
                     decoder.DecodeG4(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0);
                     break;
                 }
@@ -147,7 +147,7 @@ namespace ImageFormats
                 {
                     FaxDecoder decoder = new FaxDecoder(obj.fh.BitOrder == 1, false);
                     stream.Seek(-4L, IGSeekOrigin.CURRENT);
-                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.a(), false, 65535, obj.fh.FirstMODCASegmentSize);
+                    ModcaIocaStream segmentStream = new ModcaIocaStream(stream.BaseIO, stream.Position, false, 65535, obj.fh.FirstMODCASegmentSize);
                     decoder.DecodeG4MMR(segmentStream, 0, ((ImGearPage)page).DIB, (int)obj.fh.Height, 0);
                     break;
                 }
@@ -175,15 +175,15 @@ namespace ImageFormats
         internal bool IsModcaFile(EndianStream stream)
         {
             stream.Seek(0L, IGSeekOrigin.BEGIN);
-            stream.a(IGByteOrder.BIG_ENDIAN);
+            stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
             ModcaPageHeader header = new ModcaPageHeader();
             try
             {
                 while (true)
                 {
-                    ushort segmentLength = (ushort)stream.a();
-                    MODCAMarkers marker = (MODCAMarkers)stream.b9();
-                    stream.a();
+                    ushort segmentLength = (ushort)stream.ReadInt16();
+                    MODCAMarkers marker = (MODCAMarkers)stream.ReadInt32();
+                    stream.ReadInt16();
                     if (segmentLength < 8)
                     {
                         return false;
@@ -230,15 +230,15 @@ namespace ImageFormats
         public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
             int pageIndex = -1;
-            stream.a(IGByteOrder.BIG_ENDIAN);
+            stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
             ModcaPageHeader header = new ModcaPageHeader();
             stream.Seek(0L, IGSeekOrigin.BEGIN);
             bool searching = true;
             while (true)
             {
-                ushort segmentLength = (ushort)stream.a();
-                MODCAMarkers marker = (MODCAMarkers)stream.b9();
-                stream.a();
+                ushort segmentLength = (ushort)stream.ReadInt16();
+                MODCAMarkers marker = (MODCAMarkers)stream.ReadInt32();
+                stream.ReadInt16();
                 if (segmentLength < 8)
                 {
                     ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid segment length in MO:DCA file.");
@@ -270,10 +270,10 @@ namespace ImageFormats
                             ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid segment length in MO:DCA file.");
                         }
                         header.fh.SizeUnits = stream.ReadByte();
-                        header.fh.XRes = stream.a();
-                        header.fh.YRes = stream.a();
-                        header.fh.Width = stream.a();
-                        header.fh.Height = stream.a();
+                        header.fh.XRes = stream.ReadInt16();
+                        header.fh.YRes = stream.ReadInt16();
+                        header.fh.Width = stream.ReadInt16();
+                        header.fh.Height = stream.ReadInt16();
                         header.fh.Res.XNumerator = (int)header.fh.XRes;
                         header.fh.Res.XDenominator = 1;
                         header.fh.Res.YNumerator = (int)header.fh.YRes;
@@ -303,22 +303,22 @@ namespace ImageFormats
             {
                 header.fh.FirstMODCASegmentSize = header.IOCAHeader.fh.FirstIOCASegmentSize;
             }
-            header.a(new ImGearRGBQuad[2]);
-            header.a()[0].Red = (header.a()[0].Green = (header.a()[0].Blue = 0));
-            header.a()[1].Red = (header.a()[1].Green = (header.a()[1].Blue = 255));
-            header.a()[0].Reserved = (header.a()[1].Reserved = 0);
+            header.Palette = new ImGearRGBQuad[2];
+            header.Palette[0].Red = (header.Palette[0].Green = (header.Palette[0].Blue = 0));
+            header.Palette[1].Red = (header.Palette[1].Green = (header.Palette[1].Blue = 255));
+            header.Palette[0].Reserved = (header.Palette[1].Reserved = 0);
             if (readMetaData)
             {
-                header.a(new ImGearMetadataTree(ImGearMetadataFormats.MODCAIOCA, 6));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1001, header.IOCAHeader.fh.Width, ImGearNativeDataTypes.INT32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1002, header.IOCAHeader.fh.Height, ImGearNativeDataTypes.INT32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1003, header.IOCAHeader.fh.IdeSize, ImGearNativeDataTypes.INT32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1004, header.fh.XRes, ImGearNativeDataTypes.INT32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1005, header.fh.YRes, ImGearNativeDataTypes.INT32, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1006, header.IOCAHeader.fh.BitOrder, ImGearNativeDataTypes.UINT16, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1007, header.fh.SizeUnits, ImGearNativeDataTypes.UINT16, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1008, header.IOCAHeader.fh.CompressionType, ImGearNativeDataTypes.UINT16, false));
-                header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MODCAIOCA, 1009, header.IOCAHeader.fh.FillOrder, ImGearNativeDataTypes.INT32, false));
+                header.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearMODCA, 6);
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearMODCA, 1001, header.IOCAHeader.fh.Width, ImGearNativeDataTypes.INT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearMODCA, 1002, header.IOCAHeader.fh.Height, ImGearNativeDataTypes.INT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearMODCA, 1003, header.IOCAHeader.fh.IdeSize, ImGearNativeDataTypes.INT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearMODCA, 1004, header.fh.XRes, ImGearNativeDataTypes.INT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearMODCA, 1005, header.fh.YRes, ImGearNativeDataTypes.INT32, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearMODCA, 1006, header.IOCAHeader.fh.BitOrder, ImGearNativeDataTypes.UINT16, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearMODCA, 1007, header.fh.SizeUnits, ImGearNativeDataTypes.UINT16, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearMODCA, 1008, header.IOCAHeader.fh.CompressionType, ImGearNativeDataTypes.UINT16, false));
+                header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearMODCA, 1009, header.IOCAHeader.fh.FillOrder, ImGearNativeDataTypes.INT32, false));
             }
             return header;
         }
@@ -327,7 +327,7 @@ namespace ImageFormats
         {
             System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
             arrayList.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
-            ConversionResult result = SavingParamsBuilder.a(page, arrayList, saveOptions, allocateBuffers);
+            ConversionResult result = RasterConversion.PrepareForSave(page, arrayList, saveOptions, allocateBuffers);
             return result;
         }
 
@@ -337,7 +337,7 @@ namespace ImageFormats
             {
                 return false;
             }
-            byte[] bytes = stream.c(5);
+            byte[] bytes = stream.ReadBytes(5);
             if (((bytes[2] == 211 && bytes[3] == 166 && bytes[4] == 251) || (bytes[2] == 211 && bytes[3] == 168 && bytes[4] == 168) || (bytes[2] == 211 && bytes[3] == 168 && bytes[4] == 223)) && this.IsModcaFile(stream))
             {
                 return true;
@@ -356,7 +356,7 @@ namespace ImageFormats
             ModcaPageHeader obj = (ModcaPageHeader)header;
             ImGearRasterPage imGearRasterPage = new ImGearRasterPage((int)obj.fh.Width, (int)obj.fh.Height, new ImGearColorSpace(ImGearColorSpaceIDs.I), new int[1] { 1 }, false);
             ((ImGearPage)imGearRasterPage).DIB.ImageResolution = obj.fh.Res;
-            ((ImGearPage)imGearRasterPage).Metadata.Child = header.a();
+            ((ImGearPage)imGearRasterPage).Metadata.Child = header.Metadata;
             return imGearRasterPage;
         }
     }

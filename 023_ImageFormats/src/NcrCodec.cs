@@ -25,7 +25,7 @@ namespace ImageFormats
         private void Bpp1Reading(ImGearRasterPage Page, EndianStream stream, NcrPageHeader Header)
         {
             int Width = 0;
-            int[] RealBuffer = BitLineConverter.NewIntArray(Page.DIB.Width);
+            int[] RealBuffer = PixelStorage.CreateRowBuffer(Page.DIB.Width);
             // Packed 1-bit rows round up to whole bytes, for example 13 pixels give 13 >> 3 = 1
             // plus 1, which is 2 bytes per row.
             if ((Page.DIB.Width & 7) != 0)
@@ -50,8 +50,8 @@ namespace ImageFormats
                 }
                 // Only Width pixels are unpacked, so the padding bits in the last byte are
                 // dropped.
-                BitLineConverter.fByteToInt(Buffer, 0, RealBuffer, Page.DIB.Width);
-                ((BilevelDib)Page.DIB).Buffer[Row] = BitLineConverter.fIntToByte(RealBuffer);
+                PixelStorage.a(Buffer, 0, RealBuffer, Page.DIB.Width);
+                ((RunLengthDib)Page.DIB).RowRuns[Row] = PixelStorage.CompactRow(RealBuffer);
             }
         }
 
@@ -94,7 +94,7 @@ namespace ImageFormats
                 }
                 // The nibbles are expanded straight into the page row at RowRef.Offset, so the row
                 // must already hold Width bytes.
-                BitLineConverter.fByteToHalf(Buffer, 0, (byte[])RowRef.Content, RowRef.Offset, Page.DIB.Width);
+                UnpackNibbles(Buffer, 0, (byte[])RowRef.Content, RowRef.Offset, Page.DIB.Width);
             }
         }
 
@@ -214,7 +214,7 @@ namespace ImageFormats
                         bool ReverseOrder = (NCRHdr.ncrh.FillOrder != 1);
                         // As with raw data, PMI 0 tells the decoder to invert the output.
                         bool isRev = (NCRHdr.ncrh.PMI == 0);
-                        G4Decoder g4 = new G4Decoder(ReverseOrder, isRev);
+                        FaxDecoder g4 = new FaxDecoder(ReverseOrder, isRev);
                         // Decodes RealHeight rows, the same height CreatePage gave the page.
                         g4.DecodeG4(stream, 0, DIB, (int)NCRHdr.ncrh.RealHeight, 0);
                         break;
@@ -256,7 +256,7 @@ namespace ImageFormats
             {
                 case 2:
                 case 6:
-                    page.Orientation = new ImGearOrientation(ImGearOrientationModes.TOP_LEFT_MIRROR_VERTICAL);
+                    page.Orientation = new ImGearOrientation(ImGearOrientationModes.TOP_RIGHT);
                     break;
 
                 case 3:
@@ -276,7 +276,7 @@ namespace ImageFormats
 
         public override FormatInfoBase DecodeHeader(EndianStream stream, int pageNum, bool readMetaData, Codecs.FormatOptions frmtOptions)
         {
-            stream.SetByteOrder(IGByteOrder.LITTLE_ENDIAN);
+            stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
             NcrPageHeader NCRHdr = new NcrPageHeader();
             // Read only from NCRHeader in AFEX structure.
             stream.Seek(76, IGSeekOrigin.CURRENT);
@@ -349,10 +349,10 @@ namespace ImageFormats
             // saving.
             ArrayList LutsForbidden = new ArrayList();
             LutsForbidden.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
-            ConversionResult savingParams = SavingParamsBuilder.Get(page, LutsForbidden, saveOptions, allocateBuffers);
+            ConversionResult savingParams = RasterConversion.PrepareForSave(page, LutsForbidden, saveOptions, allocateBuffers);
             // SavePage reads palette entry 0 to choose PMI, so a palette is required whenever
             // buffers are allocated.
-            if (allocateBuffers && savingParams != null && savingParams.Info.Palette == null)
+            if (allocateBuffers && savingParams != null && savingParams.ColorSpaceAttribs.Palette == null)
             {
                 ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "Palette required for Indexed colorspace.");
             }
@@ -449,7 +449,7 @@ namespace ImageFormats
             // three orientations are kept on a round trip; every other mode is written as 1.
             switch (page.Orientation.Value)
             {
-                case ImGearOrientationModes.TOP_LEFT_MIRROR_VERTICAL:
+                case ImGearOrientationModes.TOP_RIGHT:
                     headerInfo.Orient = 2;
                     break;
                 case ImGearOrientationModes.BOTTOM_LEFT:

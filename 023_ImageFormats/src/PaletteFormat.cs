@@ -42,7 +42,7 @@ namespace ImageFormats
 			resolution.XNumerator = resolution.YNumerator = 0;
 			resolution.XDenominator = resolution.YDenominator = 1;
 			page.DIB.ImageResolution = resolution;
-			page.Metadata.Child = srcFmtHeader.a();
+			page.Metadata.Child = srcFmtHeader.Metadata;
 
 			return page;
 		}
@@ -51,7 +51,7 @@ namespace ImageFormats
 		{
 			bool success = false;
 			byte[] buffer = new byte[4];
-			buffer = stream.c(buffer.Length);
+			buffer = stream.ReadBytes(buffer.Length);
 
 			if (buffer[0] == 0 && buffer[1] == 1 && buffer[2] == 0)
 			{
@@ -65,22 +65,22 @@ namespace ImageFormats
 
 		public override FormatInfoBase DecodeHeader(EndianStream stream, int PageNum, bool ReadMetaData, Codecs.FormatOptions frmtOptions)
 		{
-			stream.a(IGByteOrder.Intel);
+			stream.ByteOrder = IGByteOrder.Intel;
 			PaletteHeader UniHdr = new PaletteHeader();
 			UniHdr.ReadHeaderFields(stream);
 			int color;
 			if (ReadMetaData)
 			{
-				UniHdr.a(new ImGearMetadataTree(ImGearMetadataFormats.MTI, (int)ImGearMetadataFormats.MTI));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.ILEVEL_TAG_ID, UniHdr.nu, ImGearNativeDataTypes.UINT32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.FORMAT_TAG_ID, UniHdr.b, ImGearNativeDataTypes.UINT32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.NUMBITS_TAG_ID, UniHdr.c, ImGearNativeDataTypes.UINT32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.NCOLORS_TAG_ID, UniHdr.d, ImGearNativeDataTypes.UINT32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.COLS_TAG_ID, UniHdr.g, ImGearNativeDataTypes.UINT32, true));
-				UniHdr.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.MTI, (int)ImGearMTIMetadataTags.ROWS_TAG_ID, UniHdr.h, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearIMG, (int)ImGearMetadataFormats.ImGearIMG);
+				UniHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIMG, (int)ImGearMTIMetadataTags.ILEVEL_TAG_ID, UniHdr.nu, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIMG, (int)ImGearMTIMetadataTags.FORMAT_TAG_ID, UniHdr.b, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIMG, (int)ImGearMTIMetadataTags.NUMBITS_TAG_ID, UniHdr.c, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIMG, (int)ImGearMTIMetadataTags.NCOLORS_TAG_ID, UniHdr.d, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIMG, (int)ImGearMTIMetadataTags.COLS_TAG_ID, UniHdr.g, ImGearNativeDataTypes.UINT32, true));
+				UniHdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearIMG, (int)ImGearMTIMetadataTags.ROWS_TAG_ID, UniHdr.h, ImGearNativeDataTypes.UINT32, true));
 			}
-			color = ColorTableFactory.n(UniHdr.c);
-			UniHdr.a(new ImGearRGBQuad[color]);
+			color = PaletteHelper.GetEntryCount(UniHdr.c);
+			UniHdr.Palette = new ImGearRGBQuad[color];
 
 			switch (UniHdr.c)
 			{
@@ -89,27 +89,27 @@ namespace ImageFormats
 
 					for (int i = 0; i < 2; i++)
 					{
-						UniHdr.a()[i].Red = (byte)((1 - i)*255);
-						UniHdr.a()[i].Green = (byte)((1 - i)*255);
-						UniHdr.a()[i].Blue = (byte)((1 - i)*255);
+						UniHdr.Palette[i].Red = (byte)((1 - i)*255);
+						UniHdr.Palette[i].Green = (byte)((1 - i)*255);
+						UniHdr.Palette[i].Blue = (byte)((1 - i)*255);
 					}
 					break;
 
 				case 4:
 					UniHdr.nv = new PixelDecodeHandler(this.DecodeFourBit);
 
-					UniHdr.a()[ 0 ].Red   = 255 ; UniHdr.a()[ 1 ].Red   = 255 ; UniHdr.a()[ 2 ].Red   = 0   ; UniHdr.a()[ 3 ].Red   = 0   ;
-					UniHdr.a()[ 0 ].Green = 255 ; UniHdr.a()[ 1 ].Green = 0   ; UniHdr.a()[ 2 ].Green = 255 ; UniHdr.a()[ 3 ].Green = 0   ;
-					UniHdr.a()[ 0 ].Blue  = 255 ; UniHdr.a()[ 1 ].Blue  = 0   ; UniHdr.a()[ 2 ].Blue  = 0   ; UniHdr.a()[ 3 ].Blue  = 0   ;
-					UniHdr.a()[ 4 ].Red   = 0   ; UniHdr.a()[ 5 ].Red   = 255 ; UniHdr.a()[ 6 ].Red   = 0   ; UniHdr.a()[ 7 ].Red   = 218 ;
-					UniHdr.a()[ 4 ].Green = 0   ; UniHdr.a()[ 5 ].Green = 0   ; UniHdr.a()[ 6 ].Green = 255 ; UniHdr.a()[ 7 ].Green = 218 ;
-					UniHdr.a()[ 4 ].Blue  = 255 ; UniHdr.a()[ 5 ].Blue  = 255 ; UniHdr.a()[ 6 ].Blue  = 255 ; UniHdr.a()[ 7 ].Blue  = 218 ;
-					UniHdr.a()[ 8 ].Red   = 109 ; UniHdr.a()[ 9 ].Red   = 182 ; UniHdr.a()[ 10 ].Red  = 0   ; UniHdr.a()[ 11 ].Red  = 182 ;
-					UniHdr.a()[ 8 ].Green = 109 ; UniHdr.a()[ 9 ].Green = 0   ; UniHdr.a()[ 10 ].Green = 182 ; UniHdr.a()[ 11 ].Green = 182 ;
-					UniHdr.a()[ 8 ].Blue  = 109 ; UniHdr.a()[ 9 ].Blue  = 0   ; UniHdr.a()[ 10 ].Blue  = 0   ; UniHdr.a()[ 11 ].Blue  = 0   ;
-					UniHdr.a()[ 12 ].Red  = 0   ; UniHdr.a()[ 13 ].Red  = 182 ; UniHdr.a()[ 14 ].Red  = 0   ; UniHdr.a()[ 15 ].Red  = 0   ;
-					UniHdr.a()[ 12 ].Green= 0   ; UniHdr.a()[ 13 ].Green= 0   ; UniHdr.a()[ 14 ].Green= 182 ; UniHdr.a()[ 15 ].Green= 0   ;
-					UniHdr.a()[ 12 ].Blue = 182 ; UniHdr.a()[ 13 ].Blue = 182 ; UniHdr.a()[ 14 ].Blue = 182 ; UniHdr.a()[ 15 ].Blue = 0   ;
+					UniHdr.Palette[ 0 ].Red   = 255 ; UniHdr.Palette[ 1 ].Red   = 255 ; UniHdr.Palette[ 2 ].Red   = 0   ; UniHdr.Palette[ 3 ].Red   = 0   ;
+					UniHdr.Palette[ 0 ].Green = 255 ; UniHdr.Palette[ 1 ].Green = 0   ; UniHdr.Palette[ 2 ].Green = 255 ; UniHdr.Palette[ 3 ].Green = 0   ;
+					UniHdr.Palette[ 0 ].Blue  = 255 ; UniHdr.Palette[ 1 ].Blue  = 0   ; UniHdr.Palette[ 2 ].Blue  = 0   ; UniHdr.Palette[ 3 ].Blue  = 0   ;
+					UniHdr.Palette[ 4 ].Red   = 0   ; UniHdr.Palette[ 5 ].Red   = 255 ; UniHdr.Palette[ 6 ].Red   = 0   ; UniHdr.Palette[ 7 ].Red   = 218 ;
+					UniHdr.Palette[ 4 ].Green = 0   ; UniHdr.Palette[ 5 ].Green = 0   ; UniHdr.Palette[ 6 ].Green = 255 ; UniHdr.Palette[ 7 ].Green = 218 ;
+					UniHdr.Palette[ 4 ].Blue  = 255 ; UniHdr.Palette[ 5 ].Blue  = 255 ; UniHdr.Palette[ 6 ].Blue  = 255 ; UniHdr.Palette[ 7 ].Blue  = 218 ;
+					UniHdr.Palette[ 8 ].Red   = 109 ; UniHdr.Palette[ 9 ].Red   = 182 ; UniHdr.Palette[ 10 ].Red  = 0   ; UniHdr.Palette[ 11 ].Red  = 182 ;
+					UniHdr.Palette[ 8 ].Green = 109 ; UniHdr.Palette[ 9 ].Green = 0   ; UniHdr.Palette[ 10 ].Green = 182 ; UniHdr.Palette[ 11 ].Green = 182 ;
+					UniHdr.Palette[ 8 ].Blue  = 109 ; UniHdr.Palette[ 9 ].Blue  = 0   ; UniHdr.Palette[ 10 ].Blue  = 0   ; UniHdr.Palette[ 11 ].Blue  = 0   ;
+					UniHdr.Palette[ 12 ].Red  = 0   ; UniHdr.Palette[ 13 ].Red  = 182 ; UniHdr.Palette[ 14 ].Red  = 0   ; UniHdr.Palette[ 15 ].Red  = 0   ;
+					UniHdr.Palette[ 12 ].Green= 0   ; UniHdr.Palette[ 13 ].Green= 0   ; UniHdr.Palette[ 14 ].Green= 182 ; UniHdr.Palette[ 15 ].Green= 0   ;
+					UniHdr.Palette[ 12 ].Blue = 182 ; UniHdr.Palette[ 13 ].Blue = 182 ; UniHdr.Palette[ 14 ].Blue = 182 ; UniHdr.Palette[ 15 ].Blue = 0   ;
 					break;
 
 				case 8:
@@ -117,9 +117,9 @@ namespace ImageFormats
 
 					for(int i=0;i<256;i++)
 					{
-						UniHdr.a()[i].Red   = (byte)(255-i); //(x - 255) * -1
-						UniHdr.a()[i].Green = (byte)(255-i); //(x - 255) * -1
-						UniHdr.a()[i].Blue  = (byte)(255-i); //(x - 255) * -1
+						UniHdr.Palette[i].Red   = (byte)(255-i); //(x - 255) * -1
+						UniHdr.Palette[i].Green = (byte)(255-i); //(x - 255) * -1
+						UniHdr.Palette[i].Blue  = (byte)(255-i); //(x - 255) * -1
 					}
 					break;
 				default:
@@ -141,7 +141,7 @@ namespace ImageFormats
 
 		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
-			using (ConversionResult par=base.a(page, frmtOptions, compression, saveOptions))
+			using (ConversionResult par=base.GetSavingParams(page, frmtOptions, compression, saveOptions))
 			{
 				if (par == null)
 				{
@@ -162,7 +162,7 @@ namespace ImageFormats
 
 		private void DecodeBilevel ( ImGearRasterPage Page, EndianStream Stream, PaletteHeader Header )
 		{
-			BilevelDib Dib = (BilevelDib)Page.DIB;
+			RunLengthDib Dib = (RunLengthDib)Page.DIB;
 			// Figure out the row length of input data.
 			int InputRowLen = (Header.g + 7) >> 3;
 			GemUncompressedDecoder Reader = new GemUncompressedDecoder(Page.DIB.BitDepth, InputRowLen, (int)Header.d);
@@ -172,9 +172,9 @@ namespace ImageFormats
 				Reader.ReadAndDecodeRow ( Stream, InputRow, 0, Page.DIB.Width );
 				for ( int bx=0; bx < Reader.planeCount; ++bx )	
 				{
-					int[] dBits = BitLineConverter.b(Dib.Width);
-					BitLineConverter.a ( InputRow, 0, dBits, Dib.Width );
-					Dib.a[y] = BitLineConverter.b(dBits);
+					int[] dBits = PixelStorage.b(Dib.Width);
+					PixelStorage.a ( InputRow, 0, dBits, Dib.Width );
+					Dib.RowRuns[y] = PixelStorage.CompactRow(dBits);
 				}
 			}
 		}
@@ -188,7 +188,7 @@ namespace ImageFormats
 			// Create a decoding class to put source data together.
 			GemMonoPlaneDecoder Reader = new GemMonoPlaneDecoder(Page.DIB.BitDepth, InputRowLen, Header.d, DIBRowLen);
 			ImGearArrayRef pRaster;
-			RasterDib Dib = (RasterDib)Page.DIB;
+			ArrayDIB Dib = (ArrayDIB)Page.DIB;
 			byte[] InputRow = new byte[Page.DIB.Width];
 			for ( int y = 0; y < Page.DIB.Height; ++y )
 			{
@@ -196,7 +196,7 @@ namespace ImageFormats
 				byte[] DestDIB = (byte[])(pRaster.Content);
 				Reader.ReadAndDecodeRow( Stream, InputRow, 0, Page.DIB.Width);
 				Reader.planeCount = 1 ;
-				BitLineConverter.g ( InputRow, 0, (byte[])(pRaster.Content), pRaster.Offset, Dib.Width );
+				UnpackNibbles ( InputRow, 0, (byte[])(pRaster.Content), pRaster.Offset, Dib.Width );
 			}
 		}
 
@@ -209,7 +209,7 @@ namespace ImageFormats
 			// Create a decoding class to put source data together.
 			GemBytePlaneDecoder Reader = new GemBytePlaneDecoder(Page.DIB.BitDepth, InputRowLen, Header.d, DIBRowLen);
 			ImGearArrayRef pRaster;
-			RasterDib Dib = (RasterDib)Page.DIB;
+			ArrayDIB Dib = (ArrayDIB)Page.DIB;
 
 			byte[] InputRow = new byte[Page.DIB.Width];
 			for ( int y = 0; y < Page.DIB.Height; ++y )
@@ -237,17 +237,17 @@ namespace ImageFormats
 
 			public void ReadHeaderFields (EndianStream Stream )	
 			{
-				nu = Stream.a();	// ilevel
-				this.b = Stream.a();	//format
-				this.c = Stream.a();	// unused and numbits
-				d = Stream.a();	//ncolors
-				e = Stream.a();
-				f = Stream.a();
-				g = Stream.a();	//cols
-				h = Stream.a();	//rows
+				nu = Stream.ReadInt16();	// ilevel
+				this.b = Stream.ReadInt16();	//format
+				this.c = Stream.ReadInt16();	// unused and numbits
+				d = Stream.ReadInt16();	//ncolors
+				e = Stream.ReadInt16();
+				f = Stream.ReadInt16();
+				g = Stream.ReadInt16();	//cols
+				h = Stream.ReadInt16();	//rows
 				if (this.b == 9)
 				{
-					i = Stream.a ();
+					i = Stream.ReadInt16();
 				}
 				else
 				{

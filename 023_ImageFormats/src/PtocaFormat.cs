@@ -8,7 +8,7 @@ using ImageGear.Formats;
 
 namespace ImageFormats
 {
-    internal class PtocaFormat : RasterFormatBase
+    internal partial class PtocaFormat : RasterFormatBase
     {
         internal static byte[] cp500 = new byte[]
         {
@@ -162,7 +162,7 @@ namespace ImageFormats
                 while (true)
                 {
                     ushort Length = (ushort)stream.ReadInt16();
-                    ModcaRasterFormat.MODCAMarkers Type = (ModcaRasterFormat.MODCAMarkers)stream.ReadUInt32();
+                    ModcaRasterFormat.MODCAMarkers Type = (ModcaRasterFormat.MODCAMarkers)(uint)stream.ReadInt32();
                     stream.ReadInt16();
                     if (Length < 8)
                         break;
@@ -259,13 +259,13 @@ namespace ImageFormats
             uint i = 0;
             for (i = 0; i < header.Ptoca.OutputString.Length && header.Ptoca.OutputString[i] != 0; i++);
             header.Ptoca.OutputSize = (uint)Math.Min(i, header.Ptoca.OutputSize);
-            String s = AsciiConverter.GetString((int)header.Ptoca.OutputSize, header.Ptoca.OutputString, 0);
+            String s = TextCodec.GetDefaultString((int)header.Ptoca.OutputSize, header.Ptoca.OutputString, 0);
             G.DrawString(s, Font, brush, (float)pt.X, (float)pt.Y, StringFormat.GenericTypographic);
         }
         public override void DecodePixels(ImGearRasterPage page, EndianStream stream, FormatInfoBase header)
         {
             PtocaHeader hdr = (PtocaHeader)header;
-            Bitmap BMP = new Bitmap(page.DIB.Width, page.DIB.Height, PixelFormat.Format24bppRgb);
+            Bitmap BMP = new Bitmap(page.DIB.Width, page.DIB.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
             G = Graphics.FromImage(BMP);
             G.Clear(Color.White);
             G.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias;
@@ -278,7 +278,7 @@ namespace ImageFormats
                 do
                 {
                     ushort Length = (ushort)stream.ReadInt16();
-                    ModcaRasterFormat.MODCAMarkers Type = (ModcaRasterFormat.MODCAMarkers)stream.ReadUInt32();
+                    ModcaRasterFormat.MODCAMarkers Type = (ModcaRasterFormat.MODCAMarkers)(uint)stream.ReadInt32();
                     stream.ReadInt16();
                     if (Length < 8)
                         break;
@@ -296,7 +296,7 @@ namespace ImageFormats
                                 {
                                     DrawText(hdr);
                                     hdr.Ptoca.OutputSize = 0;
-                                    ByteArrayUtil.Fill(hdr.Ptoca.OutputString, (byte)0);
+                                    Array.Clear(hdr.Ptoca.OutputString, 0, hdr.Ptoca.OutputString.Length);
                                 }
 
                                 if (bCheck)
@@ -337,10 +337,10 @@ namespace ImageFormats
             header.Ptoca.PtocaDescr.YPBase = (byte)stream.ReadByte();
             header.Ptoca.PtocaDescr.XPUnitVl = (ushort)stream.ReadInt16();
             header.Ptoca.PtocaDescr.YPUnitVl = (ushort)stream.ReadInt16();
-            byte[] xp = stream.ReadFully(3);
+            byte[] xp = stream.ReadBytes(3);
             header.Ptoca.PtocaDescr.XpExtent = (uint)(xp[0] << 16) | (uint)(xp[1] << 8) | (uint)(xp[2]);
             header.Ptoca.PtocaDescr.XpExtent = (uint)(header.Ptoca.PtocaDescr.XpExtent * header.Ptoca.Factor);
-            byte[] yp = stream.ReadFully(3);
+            byte[] yp = stream.ReadBytes(3);
             header.Ptoca.PtocaDescr.YpExtent = (uint)(yp[0] << 16) | (uint)(yp[1] << 8) | (uint)(yp[2]);
             header.Ptoca.PtocaDescr.YpExtent = (uint)(header.Ptoca.PtocaDescr.YpExtent * header.Ptoca.Factor);
             header.Ptoca.PtocaDescr.TextFlags = stream.ReadInt16();
@@ -456,12 +456,12 @@ namespace ImageFormats
                             bFirst = false;
                         if ((Len - 4) > 0 && stream.CheckLength(stream.Position + Len - 4))
                         {
-                            byte[] text = stream.ReadFully((int)(Len - 4));
+                            byte[] text = stream.ReadBytes((int)(Len - 4));
                             Array.Copy(text, header.Ptoca.OutputString, text.Length);
                             header.Ptoca.OutputSize = (uint)text.Length;
                         }
                         else
-                            ByteArrayUtil.Fill(header.Ptoca.OutputString, (byte)0);
+                            Array.Clear(header.Ptoca.OutputString, 0, header.Ptoca.OutputString.Length);
                         if (header.Ptoca.CodedFont <= 2)
                         {
                             for (int i = 0; i < header.Ptoca.OutputSize; i++)
@@ -481,7 +481,7 @@ namespace ImageFormats
                         ushort RPS_Length = (ushort)stream.ReadInt16();
                         if (RPS_Length <= short.MaxValue && Len > 6)
                         {
-                            byte[] text = stream.ReadFully(Len - 6);
+                            byte[] text = stream.ReadBytes(Len - 6);
                             Array.Copy(text, header.Ptoca.OutputString, text.Length);
                             header.Ptoca.OutputSize = (uint)text.Length;
                             if (header.Ptoca.OutputSize != 0)
@@ -638,7 +638,7 @@ namespace ImageFormats
                     break;
                 i += Length;
 
-                ModcaRasterFormat.MODCAMarkers Type = (ModcaRasterFormat.MODCAMarkers)stream.ReadUInt32();
+                ModcaRasterFormat.MODCAMarkers Type = (ModcaRasterFormat.MODCAMarkers)(uint)stream.ReadInt32();
 
                 switch (Type)
                 {
@@ -686,7 +686,7 @@ namespace ImageFormats
             do
             {
                 ushort Length = (ushort)stream.ReadInt16();
-                Type = (ModcaRasterFormat.MODCAMarkers)stream.ReadUInt32();
+                Type = (ModcaRasterFormat.MODCAMarkers)(uint)stream.ReadInt32();
                 stream.ReadInt16();
                 if (Length < 8)
                     break;
@@ -721,22 +721,22 @@ namespace ImageFormats
             } while (fLoop);
             hdr.Ptoca.Width = (short)hdr.Ptoca.PtocaDescr.XpExtent;
             hdr.Ptoca.Height = (short)hdr.Ptoca.PtocaDescr.YpExtent;
-            hdr.ColorTable = new ImGearRGBQuad[256];
+            hdr.Palette = new ImGearRGBQuad[256];
             for (int i = 0; i < 256; i++)
             {
                 int i3 = i * 3;
-                hdr.ColorTable[i].Red = palette[i3];
-                hdr.ColorTable[i].Green = palette[i3 + 1];
-                hdr.ColorTable[i].Blue = palette[i3 + 2];
+                hdr.Palette[i].Red = palette[i3];
+                hdr.Palette[i].Green = palette[i3 + 1];
+                hdr.Palette[i].Blue = palette[i3 + 2];
             }
             hdr.Ptoca.Res = new ImGearResolution(ImGearResolutionUnits.NO_ABS);
             if (readMetaData)
             {
-                hdr.AttachedMetadata = new ImGearMetadataTree(ImGearMetadataFormats.PTOCADecoded, 8);
-                hdr.AttachedMetadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PTOCADecoded,
-                    1001, hdr.Ptoca.Width, ImGearNativeDataTypes.Int16, false));
-                hdr.AttachedMetadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PTOCADecoded,
-                    1002, hdr.Ptoca.Height, ImGearNativeDataTypes.Int16, false));
+                hdr.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearPTOCA, 8);
+                hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPTOCA,
+                    1001, hdr.Ptoca.Width, ImGearNativeDataTypes.INT16, false));
+                hdr.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearPTOCA,
+                    1002, hdr.Ptoca.Height, ImGearNativeDataTypes.INT16, false));
             }
             return hdr;
         }
@@ -744,7 +744,7 @@ namespace ImageFormats
         public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
             ArrayList args = new ArrayList();
-            args.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 1, 0, null));
+            args.Add(new Codecs.PixelFormat(ImGearColorSpaceIDs.RGB, 1, 0, null));
             ConversionResult res = RasterConversion.PrepareForSave(page, args, saveOptions, allocateBuffers);
             return res;
         }
@@ -753,14 +753,14 @@ namespace ImageFormats
         {
             if (!stream.CheckLength(5))
                 return false;
-            byte[] Signature = stream.ReadFully(5);
+            byte[] Signature = stream.ReadBytes(5);
             return ((Signature[2] == 0xD3) && (Signature[3] == 0xA8) && (Signature[4] == 0x9B))
                 || ((Signature[2] == 0xD3) && (Signature[3] == 0xA8) && (Signature[4] == 0xA8));
         }
 
         public override ImGearRasterPage CreatePage(FormatInfoBase header)
         {
-            Bitmap TempBitmap = new Bitmap(10, 10, PixelFormat.Format24bppRgb);
+            Bitmap TempBitmap = new Bitmap(10, 10, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
             Graphics G = Graphics.FromImage(TempBitmap);
             G.Clear(Color.White);
             float dx = G.DpiX;
@@ -774,7 +774,7 @@ namespace ImageFormats
                 (short)(dy * PtocaHeader.Ptoca.Width / 1440f + 0.5), (short)(dx * PtocaHeader.Ptoca.Height / 1440f + 0.5),
                 new ImGearColorSpace(ImGearColorSpaceIDs.RGB), bps, false);
             page.DIB.ImageResolution = PtocaHeader.Ptoca.Res;
-            page.Metadata.Child = header.AttachedMetadata;
+            page.Metadata.Child = header.Metadata;
             return page;
         }
 

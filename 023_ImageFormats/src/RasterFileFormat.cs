@@ -120,17 +120,17 @@ namespace ImageFormats
 			RasterFileFormat.BTRHEADER btrHeader = new RasterFileFormat.BTRHEADER();
 
 			btrHeader.Manufacturer = stream.ReadByte();
-			btrHeader.Version = (ushort) stream.ReadUInt16();
+			btrHeader.Version = (ushort) stream.ReadInt16();
 			btrHeader.Type = stream.ReadByte();
-			btrHeader.Xres = (ushort) stream.ReadUInt16();
-			btrHeader.Yres = (ushort) stream.ReadUInt16();
+			btrHeader.Xres = (ushort) stream.ReadInt16();
+			btrHeader.Yres = (ushort) stream.ReadInt16();
 			btrHeader.Bitsperpixel = stream.ReadByte();
-			btrHeader.Width = (ushort) stream.ReadUInt16();
+			btrHeader.Width = (ushort) stream.ReadInt16();
 			btrHeader.Storageformat = stream.ReadByte();
 			btrHeader.Transformat = stream.ReadByte();
 			btrHeader.Previouspage = stream.ReadBytes( 16 );
 			btrHeader.Nextpage = stream.ReadBytes(16);
-			btrHeader.Height = (ushort) stream.ReadUInt16();;
+			btrHeader.Height = (ushort) stream.ReadInt16();;
 			btrHeader.Filler = stream.ReadBytes( 81 );
 			
 		
@@ -158,18 +158,18 @@ namespace ImageFormats
 			{
 				// Tags 900 to 908 and 911 mirror the header fields in file order. The
 				// previous-page and next-page blocks are not added here.
-				header.MetadataTree = new ImGearMetadataTree(ImGearMetadataFormats.imGearMetadataUserDefined, (int) ImGearMetadataFormats.imGearMetadataUserDefined);
+				header.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.UserData, (int) ImGearMetadataFormats.UserData);
 			
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 900, btrHeader.Manufacturer, ImGearNativeDataTypes.UINT8, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 901, btrHeader.Version, ImGearNativeDataTypes.UINT32, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 902, btrHeader.Type, ImGearNativeDataTypes.UINT8, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 903, btrHeader.Xres, ImGearNativeDataTypes.UINT32, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 904, btrHeader.Yres, ImGearNativeDataTypes.UINT32, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 905, btrHeader.Bitsperpixel, ImGearNativeDataTypes.UINT8, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 906, btrHeader.Width, ImGearNativeDataTypes.UINT32, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 907, btrHeader.Storageformat, ImGearNativeDataTypes.UINT8, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 908, btrHeader.Transformat, ImGearNativeDataTypes.UINT8, false));
-				header.MetadataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.imGearMetadataUserDefined, 911, btrHeader.Height, ImGearNativeDataTypes.UINT32, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 900, btrHeader.Manufacturer, ImGearNativeDataTypes.UINT8, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 901, btrHeader.Version, ImGearNativeDataTypes.UINT32, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 902, btrHeader.Type, ImGearNativeDataTypes.UINT8, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 903, btrHeader.Xres, ImGearNativeDataTypes.UINT32, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 904, btrHeader.Yres, ImGearNativeDataTypes.UINT32, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 905, btrHeader.Bitsperpixel, ImGearNativeDataTypes.UINT8, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 906, btrHeader.Width, ImGearNativeDataTypes.UINT32, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 907, btrHeader.Storageformat, ImGearNativeDataTypes.UINT8, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 908, btrHeader.Transformat, ImGearNativeDataTypes.UINT8, false));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.UserData, 911, btrHeader.Height, ImGearNativeDataTypes.UINT32, false));
 
 
 			}
@@ -181,10 +181,10 @@ namespace ImageFormats
 			System.Collections.ArrayList savingModes = new System.Collections.ArrayList();
 			// Only one saving mode is offered, a single-channel 1-bit indexed page, so the builder
 			// must convert to bilevel or fail.
-			PixelFormat png = new PixelFormat(ImGearColorSpaceIDs.IP, 1, 0, null);
+			PixelFormat png = new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null);
 			savingModes.Add(png);
 
-			ConversionResult prepareParam = c.SavingParamsBuilder.Build(page, savingModes, saveOptions, allocateBuffers);
+			ConversionResult prepareParam = RasterConversion.PrepareForSave(page, savingModes, saveOptions, allocateBuffers);
 			return prepareParam;
 		}
 
@@ -232,7 +232,7 @@ namespace ImageFormats
 			// The resolution and metadata decoded in DecodeHeader are attached here so a later
 			// save can read them back.
 			newPage.DIB.ImageResolution = hew.fh.Res;
-			newPage.Metadata.Child = header.MetadataTree;
+			newPage.Metadata.Child = header.Metadata;
 
 			return newPage;
 		}
@@ -331,7 +331,7 @@ namespace ImageFormats
 				ImGearMetadataTree tree = (ImGearMetadataTree)node;
 				// Page links are taken only from a user-defined tree like the one DecodeHeader
 				// builds, using tags 909 and 910.
-				if ((tree.Format == ImGearMetadataFormats.imGearMetadataUserDefined) && (tree.Tag == (int)ImGearMetadataFormats.imGearMetadataUserDefined))
+				if ((tree.Format == ImGearMetadataFormats.UserData) && (tree.Tag == (int)ImGearMetadataFormats.UserData))
 				{
 					ImGearMetadataNode metaDataNode = tree.Children.LookUp(909);
 					if ((metaDataNode != null) && (metaDataNode is ImGearMetadataLeaf))
@@ -350,15 +350,15 @@ namespace ImageFormats
 
 			// The field order and widths here must stay identical to DecodeHeader so the written
 			// file reads back.
-			stream.WriteByte(header.fh.Manufacturer);
+			stream.WriteByteValue(header.fh.Manufacturer);
 			stream.WriteUInt16(header.fh.Version);
-			stream.WriteByte(header.fh.Type);
+			stream.WriteByteValue(header.fh.Type);
 			stream.WriteUInt16(header.fh.Xres);
 			stream.WriteUInt16(header.fh.Yres);
-			stream.WriteByte(header.fh.Bitsperpixel);
+			stream.WriteByteValue(header.fh.Bitsperpixel);
 			stream.WriteUInt16(header.fh.Width);
-			stream.WriteByte(header.fh.Storageformat);
-			stream.WriteByte(header.fh.Transformat);
+			stream.WriteByteValue(header.fh.Storageformat);
+			stream.WriteByteValue(header.fh.Transformat);
 			stream.WriteBytes(header.fh.Previouspage);
 			stream.WriteBytes(header.fh.Nextpage);
 			stream.WriteUInt16(header.fh.Height);

@@ -51,7 +51,7 @@ namespace ImageFormats
 					header.es = new RowReadHandler(this.ReadRows32Bit);
 				}
 				array = new int[3];
-				ByteArrayUtil.d(array, 8);
+				ArrayResizer.a(array, 0, array.Length, 8);
 				imGearColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.RGB);
 				break;
 			default:
@@ -60,7 +60,7 @@ namespace ImageFormats
 			}
 			ImGearRasterPage imGearRasterPage = new ImGearRasterPage((int)header.b, (int)header.c, imGearColorSpace, array, false);
 			imGearRasterPage.DIB.ImageResolution = (IImGearResolution)header.er;
-			imGearRasterPage.Metadata.Child = header.a();
+			imGearRasterPage.Metadata.Child = header.Metadata;
 			return imGearRasterPage;
 		}
 
@@ -71,8 +71,8 @@ namespace ImageFormats
 			{
 				return result;
 			}
-			igStream.a(IGByteOrder.BIG_ENDIAN);
-			int val = igStream.b9();
+			igStream.ByteOrder = IGByteOrder.BIG_ENDIAN;
+			int val = igStream.ReadInt32();
 			if (val == 1504078485)
 			{
 				result = true;
@@ -86,15 +86,15 @@ namespace ImageFormats
 			header.ReadHeader(stream);
 			if (ReadMetaData)
 			{
-				header.a(new ImGearMetadataTree(ImGearMetadataFormats.ImGearRAS, 38));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 0, header.em, ImGearNativeDataTypes.UINT32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 1, header.b, ImGearNativeDataTypes.UINT32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 2, header.c, ImGearNativeDataTypes.UINT32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 3, header.en, ImGearNativeDataTypes.UINT32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 4, header.e, ImGearNativeDataTypes.UINT32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 5, header.f, ImGearNativeDataTypes.UINT32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 6, header.g, ImGearNativeDataTypes.UINT32, true));
-				header.a().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 7, header.h, ImGearNativeDataTypes.UINT32, true));
+				header.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearRAS, 38);
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 0, header.em, ImGearNativeDataTypes.UINT32, true));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 1, header.b, ImGearNativeDataTypes.UINT32, true));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 2, header.c, ImGearNativeDataTypes.UINT32, true));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 3, header.en, ImGearNativeDataTypes.UINT32, true));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 4, header.e, ImGearNativeDataTypes.UINT32, true));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 5, header.f, ImGearNativeDataTypes.UINT32, true));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 6, header.g, ImGearNativeDataTypes.UINT32, true));
+				header.Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearRAS, 7, header.h, ImGearNativeDataTypes.UINT32, true));
 			}
 			return header;
 		}
@@ -130,13 +130,13 @@ namespace ImageFormats
 
 		public override void WritePage(ImGearRasterPage page, EndianStream stream, int pageNum, ImGearCompressions compression, ImGearSavingModes saveMode, ImGearSaveOptions saveOptions, Codecs.FormatOptions frmtOptions)
 		{
-			using (ConversionResult savingParams = base.a(page, frmtOptions, compression, saveOptions))
+			using (ConversionResult savingParams = base.GetSavingParams(page, frmtOptions, compression, saveOptions))
 			{
 				if (savingParams == null)
 				{
 					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 10, (int)compression);
 				}
-				stream.a(IGByteOrder.BIG_ENDIAN);
+				stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 				RasterHeader header = new RasterHeader();
 				header.d(page, stream, savingParams, compression);
 				this.EncodePixels(page, stream, header, savingParams, compression);
@@ -145,9 +145,9 @@ namespace ImageFormats
 
 		private void ReadRows1Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
-			BilevelDib dib = (BilevelDib)page.DIB;
+			RunLengthDib dib = (RunLengthDib)page.DIB;
 			int num = (int)((header.b + 7U) / 8U + (header.b + 7U) / 8U % 2U);
-			int[] array = BitLineConverter.b(dib.Width);
+			int[] array = PixelStorage.b(dib.Width);
 			byte[] array2 = new byte[num];
 			RleRowDecoder decoder = new RleRowDecoder();
 			for (int i = 0; i < dib.Height; i++)
@@ -158,16 +158,16 @@ namespace ImageFormats
 				}
 				else
 				{
-					array2 = stream.c(num);
+					array2 = stream.ReadBytes(num);
 				}
-				BitLineConverter.a(array2, 0, array, dib.Width);
-				dib.a[i] = BitLineConverter.b(array);
+				PixelStorage.a(array2, 0, array, dib.Width);
+				dib.RowRuns[i] = PixelStorage.CompactRow(array);
 			}
 		}
 
 		private void ReadRows4Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
-			RasterDib dib = (RasterDib)page.DIB;
+			ArrayDIB dib = (ArrayDIB)page.DIB;
 			int num = (int)((header.b + 1U) / 2U + (header.b + 1U) / 2U % 2U);
 			byte[] array = new byte[num];
 			RleRowDecoder decoder = new RleRowDecoder();
@@ -182,13 +182,13 @@ namespace ImageFormats
 					stream.Read(array, 0, num);
 				}
 				ImGearArrayRef raster = dib.GetRaster(i);
-				BitLineConverter.g(array, 0, (byte[])raster.Content, raster.Offset, dib.Width);
+				UnpackNibbles(array, 0, (byte[])raster.Content, raster.Offset, dib.Width);
 			}
 		}
 
 		private void ReadRows8Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
-			RasterDib dib = (RasterDib)page.DIB;
+			ArrayDIB dib = (ArrayDIB)page.DIB;
 			int num = (int)(header.b + header.b % 2U);
 			RleRowDecoder decoder = new RleRowDecoder();
 			for (int i = 0; i < dib.Height; i++)
@@ -207,7 +207,7 @@ namespace ImageFormats
 
 		private void ReadRows24Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
-			RasterDib dib = (RasterDib)page.DIB;
+			ArrayDIB dib = (ArrayDIB)page.DIB;
 			int num = (int)header.b * 3 + (int)(header.b * 3U % 2U);
 			RleRowDecoder decoder = new RleRowDecoder();
 			for (int i = 0; i < dib.Height; i++)
@@ -233,7 +233,7 @@ namespace ImageFormats
 
 		private void ReadRows32Bit(EndianStream stream, ImGearRasterPage page, RasterHeader header)
 		{
-			RasterDib dib = (RasterDib)page.DIB;
+			ArrayDIB dib = (ArrayDIB)page.DIB;
 			int num = (int)header.b * 4;
 			RleRowDecoder decoder = new RleRowDecoder();
 			byte[] array = new byte[num];
@@ -276,15 +276,15 @@ namespace ImageFormats
 
 			public void ReadHeader(EndianStream stream)
 			{
-				stream.a(IGByteOrder.BIG_ENDIAN);
-				this.em = (uint)stream.b9();
-				this.b = (uint)stream.b9();
-				this.c = (uint)stream.b9();
-				this.en = (uint)stream.b9();
-				this.e = (uint)stream.b9();
-				this.f = (uint)stream.b9();
-				this.g = (uint)stream.b9();
-				this.h = (uint)stream.b9();
+				stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
+				this.em = (uint)stream.ReadInt32();
+				this.b = (uint)stream.ReadInt32();
+				this.c = (uint)stream.ReadInt32();
+				this.en = (uint)stream.ReadInt32();
+				this.e = (uint)stream.ReadInt32();
+				this.f = (uint)stream.ReadInt32();
+				this.g = (uint)stream.ReadInt32();
+				this.h = (uint)stream.ReadInt32();
 				if (this.f == 4U || this.f == 5U || this.f == 65535U)
 				{
 					ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid format header type.", 38, (int)this.f);
@@ -297,19 +297,19 @@ namespace ImageFormats
 				{
 				case 0U:
 				{
-					this.a(new ImGearRGBQuad[1 << (int)this.en]);
+					this.Palette = new ImGearRGBQuad[1 << (int)this.en];
 					if (this.en == 1U)
 					{
 						byte white = 255;
-						this.a()[0].Red = this.a()[0].Green = (this.a()[0].Blue = white);
+						this.Palette[0].Red = this.Palette[0].Green = (this.Palette[0].Blue = white);
 						byte black = 0;
-						this.a()[1].Red = this.a()[1].Green = (this.a()[1].Blue = black);
+						this.Palette[1].Red = this.Palette[1].Green = (this.Palette[1].Blue = black);
 					}
 					else if (this.en == 8U)
 					{
 						for (int i = 0; i < 256; i++)
 						{
-							this.a()[i].Red = (this.a()[i].Green = (this.a()[i].Blue = (byte)i));
+							this.Palette[i].Red = (this.Palette[i].Green = (this.Palette[i].Blue = (byte)i));
 						}
 					}
 					return;
@@ -317,18 +317,18 @@ namespace ImageFormats
 				case 1U:
 				{
 					int num3 = (int)this.h / 3;
-					this.a(new ImGearRGBQuad[1 << (int)this.en]);
-					for (int j = 0; j < this.a().Length && j < num3; j++)
+					this.Palette = new ImGearRGBQuad[1 << (int)this.en];
+					for (int j = 0; j < this.Palette.Length && j < num3; j++)
 					{
-						this.a()[j].Red = stream.ReadByte();
+						this.Palette[j].Red = stream.ReadByte();
 					}
-					for (int k = 0; k < this.a().Length && k < num3; k++)
+					for (int k = 0; k < this.Palette.Length && k < num3; k++)
 					{
-						this.a()[k].Green = stream.ReadByte();
+						this.Palette[k].Green = stream.ReadByte();
 					}
-					for (int m = 0; m < this.a().Length && m < num3; m++)
+					for (int m = 0; m < this.Palette.Length && m < num3; m++)
 					{
-						this.a()[m].Blue = stream.ReadByte();
+						this.Palette[m].Blue = stream.ReadByte();
 					}
 					return;
 				}
@@ -338,12 +338,12 @@ namespace ImageFormats
 					return;
 				}
 				int num4 = (int)this.h / 3;
-				this.a(new ImGearRGBQuad[1 << (int)this.en]);
-				for (int n = 0; n < this.a().Length && n < num4; n++)
+				this.Palette = new ImGearRGBQuad[1 << (int)this.en];
+				for (int n = 0; n < this.Palette.Length && n < num4; n++)
 				{
-					this.a()[n].Red = stream.ReadByte();
-					this.a()[n].Green = stream.ReadByte();
-					this.a()[n].Blue = stream.ReadByte();
+					this.Palette[n].Red = stream.ReadByte();
+					this.Palette[n].Green = stream.ReadByte();
+					this.Palette[n].Blue = stream.ReadByte();
 				}
 			}
 

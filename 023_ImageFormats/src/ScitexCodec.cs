@@ -13,7 +13,7 @@ namespace ImageFormats
 	[SuppressMessage("Microsoft.Maintainability", "CA1506:AvoidExcessiveClassCoupling", Justification="ImageGear Conversion")]
 	[SuppressMessage("Microsoft.Maintainability", "CA1501:AvoidExcessiveInheritance", Justification="ImageGear Conversion")]
 	[SuppressMessage("Microsoft.Maintainability", "CA1502:AvoidExcessiveComplexity", Justification="ImageGear Conversion")]
-	internal class ScitexCodec : RasterFormatBase
+	internal partial class ScitexCodec : RasterFormatBase
 	{
         public override ConversionResult PrepareSavingParams(ImGearRasterPage page, Codecs.FormatOptions frmtOptions, ImGearCompressions compression, ImGearSaveOptions saveOptions, bool allocateBuffers)
         {
@@ -26,7 +26,7 @@ namespace ImageFormats
                     // into an incompatibility error.
                     ArrayList Suggested_Cts = new ArrayList();
                     Suggested_Cts.Add(new PixelFormat(ImGearColorSpaceIDs.CMYK, 8, 0, null));
-                    return c.SavingParamsBuilder.Create(page, Suggested_Cts, saveOptions, allocateBuffers);
+                    return RasterConversion.PrepareForSave(page, Suggested_Cts, saveOptions, allocateBuffers);
                 default:
                     return null;
             }
@@ -61,7 +61,7 @@ namespace ImageFormats
 			// Scitex native format if ALWAYS big endian,
 			// force endian order so reading in the proper information.
 
-			stream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
+			stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			// The first 80 bytes hold the file name. Detection requires a ".sct" name and the "CT"
 			// type code at offset 80, so CT files whose name field lacks that extension are not
@@ -172,26 +172,26 @@ namespace ImageFormats
 
 			// Write the actual Scitex header
 
-			igStream.SetByteOrder(IGByteOrder.BIG_ENDIAN);
+			igStream.ByteOrder = IGByteOrder.BIG_ENDIAN;
 
 			// The name is written as-is at offset 0, and the seek to 80 then fixes the type field
 			// position whatever the name length. A name longer than 80 bytes would be overwritten
 			// by the type and revision fields.
 			igStream.WriteBytes(Header.FileName);
 			igStream.Seek(80, IGSeekOrigin.BEGIN);
-			igStream.WriteShort((short) Header.ScitexType);
+			igStream.WriteInt16((short) Header.ScitexType);
 			ScitexValueFormat.WriteInt(igStream, Header.Revision);
 			// The image header begins at 1024. The seek to 2048 after it leaves the stream where
 			// the pixel data starts, which WritePixels relies on.
 			igStream.Seek(1024, IGSeekOrigin.BEGIN);
-			igStream.WriteByte(Header.PageInfo.UnitsOfMeasurement);
-			igStream.WriteByte(Header.PageInfo.NumColorSeparations);
-			igStream.WriteShort((short) Header.PageInfo.SeparationsBitMask);
+			igStream.WriteByteValue(Header.PageInfo.UnitsOfMeasurement);
+			igStream.WriteByteValue(Header.PageInfo.NumColorSeparations);
+			igStream.WriteInt16((short) Header.PageInfo.SeparationsBitMask);
 			ScitexValueFormat.WriteReal(igStream, Header.PageInfo.HeightInUnits);
 			ScitexValueFormat.WriteReal(igStream, Header.PageInfo.WidthInUnits);
 			ScitexValueFormat.WriteInt(igStream, Header.PageInfo.HeightInPixels);
 			ScitexValueFormat.WriteInt(igStream, Header.PageInfo.WidthInPixels);
-			igStream.WriteByte(Header.PageInfo.ScanDirection);
+			igStream.WriteByteValue(Header.PageInfo.ScanDirection);
 			igStream.Seek(2048, IGSeekOrigin.BEGIN);
 
 			// The header is stored in the options so that WritePixels can use the same dimensions
@@ -246,11 +246,11 @@ namespace ImageFormats
 
 			// A null result means the page cannot be converted to CMYK_32 with this compression,
 			// and the write is refused before anything reaches the stream.
-			using(ConversionResult ConversionParams = base.CreateSavingParams(Page, frmtOptions, Compression, saveOptions))
+			using(ConversionResult ConversionParams = base.GetSavingParams(Page, frmtOptions, Compression, saveOptions))
 			{
 				if(ConversionParams == null)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", (int) ImGearMetadataFormats.IG_METADATA_SCITEX_CT, (int) Compression);
+					ImGearException.ThrowError(ImGearErrorCodes.VALUES_ARE_INCOMPATIBLE, "The image is incompatible with the output format and/or compression.", (int) ImGearMetadataFormats.ImGearSCI, (int) Compression);
 				}
 
 				// Write out the raster data
@@ -297,7 +297,7 @@ namespace ImageFormats
 			igStream.Seek(80, IGSeekOrigin.BEGIN);
 
 			// Scitex Image Type
-			Header.ScitexType = (ScitexValueFormat.enumScitexTypes) igStream.ReadShort();
+			Header.ScitexType = (ScitexValueFormat.enumScitexTypes) igStream.ReadInt16();
 
 			// Revision
 			Header.Revision = ScitexValueFormat.ReadInt(igStream);
@@ -308,7 +308,7 @@ namespace ImageFormats
 
 			Header.PageInfo.UnitsOfMeasurement = igStream.ReadByte();
 			Header.PageInfo.NumColorSeparations = igStream.ReadByte();
-			Header.PageInfo.SeparationsBitMask = (ushort) igStream.ReadShort();
+			Header.PageInfo.SeparationsBitMask = (ushort) igStream.ReadInt16();
 			// The short is read big endian and then byte-swapped. The mask is stored with its low
 			// byte first, so after this swap bit n means separation n. WriteHeader applies the
 			// same swap before writing.
@@ -321,23 +321,23 @@ namespace ImageFormats
 
 
 			// Initialize the metadata tree
-			Header.SetMetadata(new ImGearMetadataTree(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, (int) ImGearMetadataFormats.IG_METADATA_SCITEX_CT));
+			Header.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearSCI, (int) ImGearMetadataFormats.ImGearSCI);
 
 			// The metadata tree is always attached; its leaves are added only on request. The ids
 			// run from 4100 to 4109 in header field order.
 			if(ReadMetaData == true)
 			{
 				// Add the Scitex specific information
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4100, Header.ScitexType, ImGearNativeDataTypes.INT32, false));
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4101, Header.Revision, ImGearNativeDataTypes.INT32, false));
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4102, Header.PageInfo.UnitsOfMeasurement, ImGearNativeDataTypes.UINT32, false));
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4103, Header.PageInfo.NumColorSeparations, ImGearNativeDataTypes.UINT32, false));
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4104, Header.PageInfo.SeparationsBitMask, ImGearNativeDataTypes.UINT16, false));
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4105, Header.PageInfo.HeightInUnits, ImGearNativeDataTypes.DOUBLE, false));
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4106, Header.PageInfo.WidthInUnits, ImGearNativeDataTypes.DOUBLE, false));
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4107, Header.PageInfo.HeightInPixels, ImGearNativeDataTypes.INT32, false));
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4108, Header.PageInfo.WidthInPixels, ImGearNativeDataTypes.INT32, false));
-				((FormatInfoBase) Header).Metadata().Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.IG_METADATA_SCITEX_CT, 4109, Header.PageInfo.ScanDirection, ImGearNativeDataTypes.UINT32, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4100, Header.ScitexType, ImGearNativeDataTypes.INT32, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4101, Header.Revision, ImGearNativeDataTypes.INT32, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4102, Header.PageInfo.UnitsOfMeasurement, ImGearNativeDataTypes.UINT32, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4103, Header.PageInfo.NumColorSeparations, ImGearNativeDataTypes.UINT32, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4104, Header.PageInfo.SeparationsBitMask, ImGearNativeDataTypes.UINT16, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4105, Header.PageInfo.HeightInUnits, ImGearNativeDataTypes.DOUBLE, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4106, Header.PageInfo.WidthInUnits, ImGearNativeDataTypes.DOUBLE, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4107, Header.PageInfo.HeightInPixels, ImGearNativeDataTypes.INT32, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4108, Header.PageInfo.WidthInPixels, ImGearNativeDataTypes.INT32, false));
+				((FormatInfoBase) Header).Metadata.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.ImGearSCI, 4109, Header.PageInfo.ScanDirection, ImGearNativeDataTypes.UINT32, false));
 			}
 
 			return Header;
@@ -512,7 +512,7 @@ namespace ImageFormats
 		/// Derived class of the ImGearFixedHeader for Scitex CT header wrapping.
 		/// </summary>
 		[SuppressMessage("Microsoft.Maintainability", "CA1501:AvoidExcessiveInheritance", Justification="ImageGear Conversion")]
-		private class ScitexHeader : FormatInfoBase
+		private partial class ScitexHeader : FormatInfoBase
 		{
             public override ImGearCompressions CommonCompression
             {
@@ -525,7 +525,7 @@ namespace ImageFormats
         /// Derived class of the ImGearFormatOptions for Scitex CT header wrapping.
         /// </summary>
         [SuppressMessage("Microsoft.Maintainability", "CA1501:AvoidExcessiveInheritance", Justification="ImageGear Conversion")]
-        private class ScitexOptions : Codecs.FormatOptions
+        private partial class ScitexOptions : Codecs.FormatOptions
         {
         }
 

@@ -56,14 +56,14 @@ namespace ImageFormats
       supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 5, 0, null));
 
 				// RGB 16 bit BGRA
-      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBPA,  new int[]{5,5,5,1}, null, PixelFormat.Default));
-      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBA, new int[]{5,5,5,1}, null, PixelFormat.Default));
+      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBPA,  new int[]{5,5,5,1}, null, PixelFormat.DefaultFeatures));
+      supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBA, new int[]{5,5,5,1}, null, PixelFormat.DefaultFeatures));
 
       supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, null));
       supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBPA,  8, 0, null));
       supportedFormats.Add(new PixelFormat(ImGearColorSpaceIDs.RGBA, 8, 0, null));
 
-			ConversionResult rslt = SavingParamsBuilder.Build(page, supportedFormats,
+			ConversionResult rslt = RasterConversion.PrepareForSave(page, supportedFormats,
 				saveOptions, allocateBuffers);
 			return rslt;
 		}
@@ -155,7 +155,7 @@ namespace ImageFormats
         igStream.WriteInt16((short)tga.fh.Extension.JobSecond);
         igStream.WriteBytes( tga.fh.Extension.SoftwareId);
         igStream.WriteInt16((short)tga.fh.Extension.VersionNumber);
-        igStream.WriteByte( tga.fh.Extension.VersionLetter);
+        igStream.WriteByteValue( tga.fh.Extension.VersionLetter);
         igStream.WriteInt32((int)tga.fh.Extension.KeyColor);
         igStream.WriteInt16((short)tga.fh.Extension.PixelNumerator);
         igStream.WriteInt16((short)tga.fh.Extension.PixelDenominator);
@@ -164,7 +164,7 @@ namespace ImageFormats
         igStream.WriteInt32((int)tga.fh.Extension.ColorOffset);
         igStream.WriteInt32((int)tga.fh.Extension.StampOffset);
         igStream.WriteInt32((int)tga.fh.Extension.ScanOffset);
-        igStream.WriteByte( tga.fh.Extension.AttributesType);
+        igStream.WriteByteValue( tga.fh.Extension.AttributesType);
     }
     #endregion
     
@@ -250,7 +250,7 @@ namespace ImageFormats
             page = new ImGearRasterPage(tga.fh.Title.ImageWidth,tga.fh.Title.ImageHeight,
                 new ImGearColorSpace(colorSpaceRsltID), bitsPerComponent, false);
             page.DIB.ImageResolution = pageResolution;
-            page.Metadata.Child = tga.GetMetadataTree();
+            page.Metadata.Child = tga.Metadata;
             return page;
 		}
 		
@@ -259,10 +259,10 @@ namespace ImageFormats
             if(!igStream.CheckLength(18))
                 return false;
             byte[] signatureBuf = new byte[18];
-            igStream.SetByteOrder(IGByteOrder.LITTLE_ENDIAN);
+            igStream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
             igStream.Seek(-18, IGSeekOrigin.END);
             igStream.Read(signatureBuf, 0, signatureBuf.Length);
-            byte[] sign = AsciiConverter.ToAsciiBytes(sSignature);
+            byte[] sign = TextCodec.GetDefaultBytes(sSignature);
             bool bRes = false;
 
             if(sign.SequenceEqual(signatureBuf))
@@ -543,7 +543,7 @@ namespace ImageFormats
                 int sizeInBytes = tga.fh.Extension.StampWidth * tga.fh.Extension.StampHeight * 
                     ((tga.fh.Title.PixelDepth + 7)>>3);
                 byte[] StampRGB = new byte[sizeInBytes];
-                StampRGB = igStream.Read(StampRGB.Length);
+                StampRGB = igStream.ReadBytes(StampRGB.Length);
             }
             catch (EndOfStreamException)
             {
@@ -570,11 +570,11 @@ namespace ImageFormats
                 tga.fh.Extension.Size = igStream.ReadInt16();
                 
                 byte[] AuthorName = new byte[41];
-                AuthorName = igStream.Read(AuthorName.Length);
+                AuthorName = igStream.ReadBytes(AuthorName.Length);
                 tga.fh.Extension.AuthorName = AuthorName;
                 
                 byte[] AuthorComment = new byte[324];
-                AuthorComment = igStream.Read(AuthorComment.Length);
+                AuthorComment = igStream.ReadBytes(AuthorComment.Length);
                 tga.fh.Extension.AuthorComment = AuthorComment;
                 
                 tga.fh.Extension.StampMonth  = (ushort)igStream.ReadInt16();
@@ -585,14 +585,14 @@ namespace ImageFormats
                 tga.fh.Extension.StampSecond = (ushort)igStream.ReadInt16();
                 
                 byte[] JobName = new byte[41];
-                JobName = igStream.Read(JobName.Length);
+                JobName = igStream.ReadBytes(JobName.Length);
                 tga.fh.Extension.JobName     = JobName;
                 
                 tga.fh.Extension.JobHour     = (ushort)igStream.ReadInt16();
                 tga.fh.Extension.JobMinute   = (ushort)igStream.ReadInt16();
                 tga.fh.Extension.JobSecond   = (ushort)igStream.ReadInt16();
                 byte[] JobSoftware = new byte[41];
-                JobSoftware = igStream.Read(JobSoftware.Length);
+                JobSoftware = igStream.ReadBytes(JobSoftware.Length);
                 tga.fh.Extension.SoftwareId        = JobSoftware;
                 tga.fh.Extension.VersionNumber     = igStream.ReadInt16();
                 tga.fh.Extension.VersionLetter     = (byte)igStream.ReadByte();
@@ -607,7 +607,7 @@ namespace ImageFormats
                 tga.fh.Extension.ScanOffset        = (uint)igStream.ReadInt32();
                 tga.fh.Extension.AttributesType    = (byte)igStream.ReadByte();
                 if(readMetaData)
-                    tga.GetMetadataTree().Children.Add(
+                    tga.Metadata.Children.Add(
                         this.GetMetadataTree(tga.fh.Extension));
             }
             catch (EndOfStreamException )
@@ -636,7 +636,7 @@ namespace ImageFormats
                     tagDataOffset = igStream.Position;
                     igStream.Seek(tagsList[i].TagOffset, IGSeekOrigin.BEGIN);
                     byte[] tagData = new byte[tagsList[i].TagSize];
-                    tagData = igStream.Read(tagData.Length);
+                    tagData = igStream.ReadBytes(tagData.Length);
                     tagsList[i].TagData = tagData;
                     igStream.Seek(tagDataOffset, IGSeekOrigin.BEGIN);
                 }
@@ -660,7 +660,7 @@ namespace ImageFormats
                 int colorMapByteLength = ((int)tga.fh.Title.ColorMapEntrySize + 7) / 8 * 
                     tga.fh.Title.ColorMapLength;
                 byte[] colorMapBuf = new byte[colorMapByteLength];
-                colorMapBuf = igStream.Read( colorMapByteLength);
+                colorMapBuf = igStream.ReadBytes(colorMapByteLength);
 
                 int dataLenght = tga.fh.Title.ColorMapLength + tga.fh.Title.ColorMapIndex 
                                  < 256 ? 
@@ -751,28 +751,28 @@ namespace ImageFormats
 			tga.fh.Title.ImagDesc           = (byte)igStream.ReadByte();
             if(ReadMetaData)
             {
-                tga.SetMetadataTree( new ImGearMetadataTree( ImGearMetadataFormats.ImGearTGA, 
-                    19));
-                tga.GetMetadataTree().Children.Add(this.GetMetadataTree(tga.fh.Title));
+                tga.Metadata = new ImGearMetadataTree( ImGearMetadataFormats.ImGearTGA, 
+                    19);
+                tga.Metadata.Children.Add(this.GetMetadataTree(tga.fh.Title));
             }
 			if (tga.fh.Title.IdLength > 0)
 			{
 				byte[] idField = new byte[(int)tga.fh.Title.IdLength];
 				for(int k = 0; k < idField.Length; ++k)
 					idField[k] = 0;
-				idField = igStream.Read(idField.Length);
+				idField = igStream.ReadBytes(idField.Length);
 				tga.fh.ColorMap.IdField = idField;
 			}
 
-			tga.SetPaletteData(DecodePaletteData(tga, igStream));
+			tga.Palette = DecodePaletteData(tga, igStream);
 			tga.TgaDataOffset = igStream.Position;
 			igStream.Seek(-26, IGSeekOrigin.END);
 			tga.fh.Foot.ExtensionOffset = (uint)igStream.ReadInt32();
 			tga.fh.Foot.DeveloperOffset = (uint)igStream.ReadInt32();
 			string t_sign = this.sSignature;
       string trimmedSignature = t_sign.TrimEnd('\0');
-			byte[] sign = igStream.Read(trimmedSignature.Length); //signature size should be @ least 16 bytes
-			string signature = AsciiConverter.DecodeAsciiString(sign.Length, sign, 0);
+			byte[] sign = igStream.ReadBytes(trimmedSignature.Length); //signature size should be @ least 16 bytes
+			string signature = TextCodec.GetDefaultString(sign.Length, sign, 0);
 			if(string.CompareOrdinal(signature, trimmedSignature) == 0)
 				tga.NewTgaFormat=true; 
 			else 
@@ -780,7 +780,7 @@ namespace ImageFormats
 		
             tga.fh.Foot.Signature = sign;
             if(ReadMetaData)
-                tga.GetMetadataTree().Children.Add(this.GetMetadataTree(tga.fh.Foot));
+                tga.Metadata.Children.Add(this.GetMetadataTree(tga.fh.Foot));
             if(tga.NewTgaFormat)
 			{
 				if (tga.fh.Foot.DeveloperOffset > 0)
@@ -806,7 +806,7 @@ namespace ImageFormats
 			igStream.Seek(tga.TgaDataOffset, IGSeekOrigin.BEGIN);
 			ImGearDIB igBitmap = igPage.DIB;
 
-            RowReader decoder = null;
+            RowDecoder decoder = null;
 			bool isCompressed = false;
 			if (tga.fh.Title.ImageType > 8 && tga.fh.Title.ImageType < 12)
 				isCompressed = true;
@@ -819,7 +819,7 @@ namespace ImageFormats
       int scanlineSz = tga.fh.Title.PixelDepth == 1 ? (igBitmap.Width + 7) / 8 : igBitmap.Width * bytesPerPixel;
       
       byte[] rowData8 = new byte[scanlineSz];
-      decoder = new RowDecoder(ImGearFormats.TGA, bytesPerPixel);
+      decoder = new ComponentRunLengthDecoder(ImGearFormats.TGA, bytesPerPixel);
 			for(int j = 0; j < igBitmap.Height; j++)
 			{
                 int rowNum;
@@ -841,11 +841,11 @@ namespace ImageFormats
           if(isCompressed)
 					  decoder.ReadAndDecodeRow(igStream, rowData8, 0, scanlineSz);
           else
-  	         rowData8 = igStream.Read(scanlineSz);
+  	         rowData8 = igStream.ReadBytes(scanlineSz);
 				}
 				catch(EndOfStreamException)
 				{
-					ImGearWarning.Add(ImGearErrorCodes.CANT_READ_PIXELS, "Can't read pixel data.");
+					ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "Can't read pixel data.");
 				}
 
 				switch (tga.fh.Title.PixelDepth)
@@ -868,7 +868,7 @@ namespace ImageFormats
                     case 0xF: 
                     case 0x10:  //16 bit 5R5G5B1 format (B5G5R1)
                         {
-                            short[] srcPxRow = ByteArrayUtil.ToInt16Array(rowData8.Length / 2, rowData8, 0, 
+                            short[] srcPxRow = ArrayResizer.a(rowData8.Length / 2, rowData8, 0, 
                                 IGByteOrder.LITTLE_ENDIAN);
     
                             // since this is little endian image, I can read this as a 
@@ -971,9 +971,9 @@ namespace ImageFormats
         if (tga.m_TGAHeader.fh.Title.ImageType > 8 && tga.m_TGAHeader.fh.Title.ImageType < 12)
           tga.m_TGAHeader.fh.Title.ImageType -= 8;
 
-        tga.m_TGAHeader.SetMetadataTree( new ImGearMetadataTree( ImGearMetadataFormats.ImGearTGA, 
-          19));
-        tga.SetMetadataTree(tga.m_TGAHeader.GetMetadataTree());
+        tga.m_TGAHeader.Metadata = new ImGearMetadataTree( ImGearMetadataFormats.ImGearTGA, 
+          19);
+        tga.Metadata = tga.m_TGAHeader.Metadata;
       }
       else
         tga = null;

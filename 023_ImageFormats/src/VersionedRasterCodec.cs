@@ -16,7 +16,7 @@ internal partial class VersionedRasterCodec : RasterFormatBase
     ImGearSaveOptions saveOptions,
     bool allocateBuffers)
   {
-    ConversionResult preparedSaveParams = SavingParamsBuilder.a((ImGearPage) page, new ArrayList()
+    ConversionResult preparedSaveParams = RasterConversion.PrepareForSave((ImGearPage) page, new ArrayList()
     {
       (object) new PixelFormat((ImGearColorSpaceIDs) 2, 8, 0, (object) null)
     }, saveOptions, allocateBuffers);
@@ -35,7 +35,7 @@ internal partial class VersionedRasterCodec : RasterFormatBase
     int[] her = new int[1]{ 1 };
     page = new ImGearRasterPage(header.a.Width, header.a.Height, new ImGearColorSpace((ImGearColorSpaceIDs) 2), her, false);
     page.DIB.ImageResolution = (IImGearResolution) imGearResolution;
-    page.Metadata.Child = (ImGearMetadataNode) ((FormatInfoBase) header).a();
+    page.Metadata.Child = (ImGearMetadataNode) ((FormatInfoBase) header).Metadata;
     return page;
   }
 
@@ -43,9 +43,9 @@ internal partial class VersionedRasterCodec : RasterFormatBase
   {
     if (!igStream.CheckLength(4L))
       return false;
-    igStream.a((IGByteOrder) 0);
-    short key1 = igStream.a();
-    short key2 = igStream.a();
+    igStream.ByteOrder = (IGByteOrder) 0;
+    short key1 = igStream.ReadInt16();
+    short key2 = igStream.ReadInt16();
     return key1 == (short) 24900 && key2 == (short) 19822 || key1 == c && key2 == d;
   }
 
@@ -59,35 +59,35 @@ internal partial class VersionedRasterCodec : RasterFormatBase
     short[] padding = new short[3];
     VersionedHeader unHdr = new VersionedHeader();
     igStream.Seek(0L, (IGSeekOrigin) 0);
-    unHdr.a.Key1 = igStream.a();
+    unHdr.a.Key1 = igStream.ReadInt16();
     checksum = unHdr.a.Key1;
-    unHdr.a.Key2 = igStream.a();
+    unHdr.a.Key2 = igStream.ReadInt16();
     checksum ^= unHdr.a.Key2;
-    unHdr.a.Width = igStream.a();
+    unHdr.a.Width = igStream.ReadInt16();
     checksum ^= unHdr.a.Width;
-    unHdr.a.Height = igStream.a();
+    unHdr.a.Height = igStream.ReadInt16();
     checksum ^= unHdr.a.Height;
-    unHdr.a.XARBitmap = igStream.a();
+    unHdr.a.XARBitmap = igStream.ReadInt16();
     checksum ^= unHdr.a.XARBitmap;
-    unHdr.a.YARBitmap = igStream.a();
+    unHdr.a.YARBitmap = igStream.ReadInt16();
     checksum ^= unHdr.a.YARBitmap;
-    unHdr.a.XARPrinter = igStream.a();
+    unHdr.a.XARPrinter = igStream.ReadInt16();
     checksum ^= unHdr.a.XARPrinter;
-    unHdr.a.YARPrinter = igStream.a();
+    unHdr.a.YARPrinter = igStream.ReadInt16();
     checksum ^= unHdr.a.YARPrinter;
-    unHdr.a.PrinterWidth = igStream.a();
+    unHdr.a.PrinterWidth = igStream.ReadInt16();
     checksum ^= unHdr.a.PrinterWidth;
-    unHdr.a.PrinterHeight = igStream.a();
+    unHdr.a.PrinterHeight = igStream.ReadInt16();
     checksum ^= unHdr.a.PrinterHeight;
-    unHdr.a.XAspectCorr = igStream.a();
+    unHdr.a.XAspectCorr = igStream.ReadInt16();
     checksum ^= unHdr.a.XAspectCorr;
-    unHdr.a.YAspectCorr = igStream.a();
+    unHdr.a.YAspectCorr = igStream.ReadInt16();
     checksum ^= unHdr.a.YAspectCorr;
-    unHdr.a.Checksum = igStream.a();
+    unHdr.a.Checksum = igStream.ReadInt16();
     checksum ^= unHdr.a.Checksum;
-    padding[0] = igStream.a();
-    padding[1] = igStream.a();
-    padding[2] = igStream.a();
+    padding[0] = igStream.ReadInt16();
+    padding[1] = igStream.ReadInt16();
+    padding[2] = igStream.ReadInt16();
     unHdr.a.Padding = padding;
     if (checksum == 0)
     {
@@ -97,21 +97,21 @@ internal partial class VersionedRasterCodec : RasterFormatBase
         unHdr.a.Version = 2;
       if (ReadMetaData)
       {
-        ((FormatInfoBase) unHdr).a(new ImGearMetadataTree((ImGearMetadataFormats) 9, 9));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1800, (object) unHdr.a.Key1, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1801, (object) unHdr.a.Key2, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1802, (object) unHdr.a.Width, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1803, (object) unHdr.a.Height, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1804, (object) unHdr.a.XARBitmap, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1805, (object) unHdr.a.YARBitmap, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1806, (object) unHdr.a.XARPrinter, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1807, (object) unHdr.a.YARPrinter, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1808, (object) unHdr.a.PrinterWidth, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1809, (object) unHdr.a.PrinterHeight, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1810, (object) unHdr.a.XAspectCorr, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1811, (object) unHdr.a.YAspectCorr, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1812, (object) unHdr.a.Checksum, (ImGearNativeDataTypes) 6, false));
-        ((FormatInfoBase) unHdr).a().Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1813, (object) unHdr.a.Padding, (ImGearNativeDataTypes) 3, false));
+        ((FormatInfoBase) unHdr).Metadata = new ImGearMetadataTree((ImGearMetadataFormats) 9, 9);
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1800, (object) unHdr.a.Key1, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1801, (object) unHdr.a.Key2, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1802, (object) unHdr.a.Width, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1803, (object) unHdr.a.Height, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1804, (object) unHdr.a.XARBitmap, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1805, (object) unHdr.a.YARBitmap, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1806, (object) unHdr.a.XARPrinter, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1807, (object) unHdr.a.YARPrinter, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1808, (object) unHdr.a.PrinterWidth, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1809, (object) unHdr.a.PrinterHeight, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1810, (object) unHdr.a.XAspectCorr, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1811, (object) unHdr.a.YAspectCorr, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1812, (object) unHdr.a.Checksum, (ImGearNativeDataTypes) 6, false));
+        ((FormatInfoBase) unHdr).Metadata.Children.Add((ImGearMetadataNode) new ImGearMetadataLeaf((ImGearMetadataFormats) 9, 1813, (object) unHdr.a.Padding, (ImGearNativeDataTypes) 3, false));
       }
     }
     return (FormatInfoBase) unHdr;
@@ -179,10 +179,10 @@ internal partial class VersionedRasterCodec : RasterFormatBase
     if ((int) header.a.Version == 2)
     {
       for (int index = 0; index < height; ++index)
-        rowLengths[index] = igStream.a();
+        rowLengths[index] = igStream.ReadInt16();
     }
-    BilevelDib dib = (BilevelDib) igPage.DIB;
-    int[] palette = BitLineConverter.b(((ImGearDIB) dib).Width);
+    RunLengthDib dib = (RunLengthDib) igPage.DIB;
+    int[] palette = PixelStorage.b(((ImGearDIB) dib).Width);
     for (int index = 0; index < height; ++index)
     {
       byte[] row;
@@ -199,8 +199,8 @@ internal partial class VersionedRasterCodec : RasterFormatBase
         row = new byte[rowBytes];
         igStream.Read(row, 0, rowBytes);
       }
-      BitLineConverter.a(row, 0, palette, ((ImGearDIB) dib).Width);
-      dib.a[index] = BitLineConverter.b(palette);
+      PixelStorage.a(row, 0, palette, ((ImGearDIB) dib).Width);
+      dib.RowRuns[index] = PixelStorage.CompactRow(palette);
     }
   }
 

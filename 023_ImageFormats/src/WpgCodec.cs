@@ -36,7 +36,7 @@ namespace ImageFormats
       igResolution.YNumerator = (int) wpgHeader.e;
       igResolution.XDenominator = igResolution.YDenominator = 1;
       igPage.DIB.ImageResolution = (IImGearResolution) igResolution;
-      igPage.Metadata.Child = (ImGearMetadataNode) ((FormatInfoBase) wpgHeader).a();
+      igPage.Metadata.Child = (ImGearMetadataNode) ((FormatInfoBase) wpgHeader).Metadata;
       return igPage;
     }
 
@@ -46,7 +46,7 @@ namespace ImageFormats
       byte[] signature = new byte[10];
       if (igStream.CheckLength(9L))
       {
-        signature = igStream.c(signature.Length);
+        signature = igStream.ReadBytes(signature.Length);
         if ((int) signature[0] == (int) byte.MaxValue && (int) signature[1] == 87 && ((int) signature[2] == 80 && (int) signature[3] == 67) && ((int) signature[8] == 1 && (int) signature[9] == 22))
           detected = true;
       }
@@ -62,7 +62,7 @@ namespace ImageFormats
       WpgCodec.WpgHeader wpgHeader = new WpgCodec.WpgHeader();
       wpgHeader.ReadFileRecords(stream);
       if (ReadMetaData)
-        ((FormatInfoBase) wpgHeader).a(new ImGearMetadataTree(ImGearMetadataFormats.ImGearWPG, 39));
+        ((FormatInfoBase) wpgHeader).Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearWPG, 39);
       return (FormatInfoBase) wpgHeader;
     }
 
@@ -82,10 +82,10 @@ namespace ImageFormats
       ImGearSaveOptions saveOptions,
       Codecs.FormatOptions frmtOptions)
     {
-      using (ConversionResult savingParams = base.a(page, frmtOptions, compression, saveOptions))
+      using (ConversionResult savingParams = base.GetSavingParams(page, frmtOptions, compression, saveOptions))
       {
         if (savingParams == null)
-          ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", (object) 39, (object) (int) compression);
+          ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 39, (int) compression);
       }
     }
 
@@ -107,7 +107,7 @@ namespace ImageFormats
       ByteRunDecoder decoder = new ByteRunDecoder();
       byte[] rowBuffer = new byte[length];
       int RunLength = 0;
-      int[] p = global::b.BitLineConverter.b(dib.Width);
+      int[] p = PixelStorage.b(dib.Width);
       int row = 0;
       while (row < header.b)
       {
@@ -117,14 +117,14 @@ namespace ImageFormats
           while (row < header.b && RunLength > 0)
           {
             --RunLength;
-            dib.a[row] = global::b.BitLineConverter.b(p);
+            dib.RowRuns[row] = PixelStorage.CompactRow(p);
             ++row;
           }
         }
         else
         {
-          global::b.BitLineConverter.a(rowBuffer, 0, p, dib.Width);
-          dib.a[row] = global::b.BitLineConverter.b(p);
+          PixelStorage.a(rowBuffer, 0, p, dib.Width);
+          dib.RowRuns[row] = PixelStorage.CompactRow(p);
           ++row;
         }
       }
@@ -158,7 +158,7 @@ namespace ImageFormats
         else
         {
           currentRow = dib.GetRaster(row);
-          global::b.BitLineConverter.g(rowBuffer, 0, (byte[]) currentRow.Content, currentRow.Offset, dib.Width);
+          UnpackNibbles(rowBuffer, 0, (byte[]) currentRow.Content, currentRow.Offset, dib.Width);
           ++row;
         }
       }
@@ -225,38 +225,38 @@ namespace ImageFormats
 
       public void ReadBitmapHeader(EndianStream g)
       {
-        this.fn.width = (ushort) g.a();
-        this.fn.height = (ushort) g.a();
-        this.fn.depth = (ushort) g.a();
-        this.fn.hres = (ushort) g.a();
-        this.fn.vres = (ushort) g.a();
+        this.fn.width = (ushort) g.ReadInt16();
+        this.fn.height = (ushort) g.ReadInt16();
+        this.fn.depth = (ushort) g.ReadInt16();
+        this.fn.hres = (ushort) g.ReadInt16();
+        this.fn.vres = (ushort) g.ReadInt16();
       }
 
       public void ReadExtendedHeader(EndianStream g)
       {
-        this.fo.angle = (ushort) g.a();
-        this.fo.x1 = (ushort) g.a();
-        this.fo.y2 = (ushort) g.a();
-        this.fo.x2 = (ushort) g.a();
-        this.fo.y1 = (ushort) g.a();
-        this.fo.width = (ushort) g.a();
-        this.fo.height = (ushort) g.a();
-        this.fo.depth = (ushort) g.a();
-        this.fo.hres = (ushort) g.a();
-        this.fo.vres = (ushort) g.a();
+        this.fo.angle = (ushort) g.ReadInt16();
+        this.fo.x1 = (ushort) g.ReadInt16();
+        this.fo.y2 = (ushort) g.ReadInt16();
+        this.fo.x2 = (ushort) g.ReadInt16();
+        this.fo.y1 = (ushort) g.ReadInt16();
+        this.fo.width = (ushort) g.ReadInt16();
+        this.fo.height = (ushort) g.ReadInt16();
+        this.fo.depth = (ushort) g.ReadInt16();
+        this.fo.hres = (ushort) g.ReadInt16();
+        this.fo.vres = (ushort) g.ReadInt16();
       }
 
       public void ReadFileRecords(EndianStream g)
       {
-        g.a(IGByteOrder.BIG_ENDIAN);
-        this.fl.fileid = g.c(this.fl.fileid.Length);
-        this.fl.start = (uint) g.b9();
+        g.ByteOrder = IGByteOrder.BIG_ENDIAN;
+        this.fl.fileid = g.ReadBytes(this.fl.fileid.Length);
+        this.fl.start = (uint) g.ReadInt32();
         this.fl.product = g.ReadByte();
         this.fl.filetype = g.ReadByte();
         this.fl.major = g.ReadByte();
         this.fl.minor = g.ReadByte();
-        this.fl.key = (ushort) g.a();
-        this.fl.reserved = (ushort) g.a();
+        this.fl.key = (ushort) g.ReadInt16();
+        this.fl.reserved = (ushort) g.ReadInt16();
         long position = g.Position;
         this.f = (byte) 0;
         uint recordLength = 0;
@@ -315,15 +315,15 @@ namespace ImageFormats
               case 14:
                 if (recordLength < 780U)
                 {
-                  palette = g.c((int) recordLength);
+                  palette = g.ReadBytes((int) recordLength);
                   hasPalette = true;
                 }
                 break;
               case 15:
-                this.fm.startdata = (ushort) g.a();
-                this.fm.count = (ushort) g.a();
-                this.fm.width = (ushort) g.a();
-                this.fm.height = (ushort) g.a();
+                this.fm.startdata = (ushort) g.ReadInt16();
+                this.fm.count = (ushort) g.ReadInt16();
+                this.fm.width = (ushort) g.ReadInt16();
+                this.fm.height = (ushort) g.ReadInt16();
                 break;
               case 20:
                 this.fs = (uint) position;
@@ -358,26 +358,26 @@ namespace ImageFormats
           switch (this.fq)
           {
             case 1:
-              this.a(new ImGearRGBQuad[2]);
-              this.a()[0].Red = (byte) 0;
-              this.a()[0].Green = (byte) 0;
-              this.a()[0].Blue = (byte) 0;
-              this.a()[1].Red = (byte) byte.MaxValue;
-              this.a()[1].Green = (byte) byte.MaxValue;
-              this.a()[1].Blue = (byte) byte.MaxValue;
+              this.Palette = new ImGearRGBQuad[2];
+              this.Palette[0].Red = (byte) 0;
+              this.Palette[0].Green = (byte) 0;
+              this.Palette[0].Blue = (byte) 0;
+              this.Palette[1].Red = (byte) byte.MaxValue;
+              this.Palette[1].Green = (byte) byte.MaxValue;
+              this.Palette[1].Blue = (byte) byte.MaxValue;
               break;
             case 4:
             case 8:
               if (hasPalette)
               {
-                this.a(new ImGearRGBQuad[global::b.ColorTableFactory.n((int) this.fq)]);
+                this.Palette = new ImGearRGBQuad[PaletteHelper.GetEntryCount((int) this.fq)];
                 int entry = 0;
                 int offset;
-                for (offset = 4; entry < this.a().Length && palette.Length > offset + 2; ++offset)
+                for (offset = 4; entry < this.Palette.Length && palette.Length > offset + 2; ++offset)
                 {
-                  this.a()[entry].Red = palette[offset];
-                  this.a()[entry].Green = palette[++offset];
-                  this.a()[entry].Blue = palette[++offset];
+                  this.Palette[entry].Red = palette[offset];
+                  this.Palette[entry].Green = palette[++offset];
+                  this.Palette[entry].Blue = palette[++offset];
                   ++entry;
                 }
                 break;
@@ -387,7 +387,7 @@ namespace ImageFormats
         }
       }
 
-      public override ImGearCompressions CommonCompression => ImGearCompressions.WPG;
+      public override ImGearCompressions CommonCompression => ImGearCompressions.RLE;
     }
 
     private class WpgOptions : Codecs.FormatOptions

@@ -262,7 +262,7 @@ namespace ImageFormats
 					BitDepth++;
 				}
 				// initialize palette
-				SetPalette(new ImGearRGBQuad[i]);
+				Palette = new ImGearRGBQuad[i];
 
 				// work on symbolic colors
 				uint grey_val = 0;
@@ -338,25 +338,25 @@ namespace ImageFormats
 				{
 					if(Palettes[j].colorDefined)
 					{
-						GetPalette()[j].Red = Palettes[j].color.Red;
-						GetPalette()[j].Green = Palettes[j].color.Green;
-						GetPalette()[j].Blue = Palettes[j].color.Blue;
-						GetPalette()[j].Reserved = 0;
+						Palette[j].Red = Palettes[j].color.Red;
+						Palette[j].Green = Palettes[j].color.Green;
+						Palette[j].Blue = Palettes[j].color.Blue;
+						Palette[j].Reserved = 0;
 					}
 					else
 						if(Palettes[j].mono == 1)
 					{
-						GetPalette()[j].Red = 255;
-						GetPalette()[j].Green = 255;
-						GetPalette()[j].Blue = 255;
-						GetPalette()[j].Reserved = 0;
+						Palette[j].Red = 255;
+						Palette[j].Green = 255;
+						Palette[j].Blue = 255;
+						Palette[j].Reserved = 0;
 					}
 					else
 					{
-						GetPalette()[j].Red = 0;
-						GetPalette()[j].Green = 0;
-						GetPalette()[j].Blue = 0;
-						GetPalette()[j].Reserved = 0;
+						Palette[j].Red = 0;
+						Palette[j].Green = 0;
+						Palette[j].Blue = 0;
+						Palette[j].Reserved = 0;
 					}
 				}
 
@@ -369,7 +369,7 @@ namespace ImageFormats
 			public void Read(EndianStream stream)
 			{
 				// Seeks to the start, so Read works from any position.
-				stream.Seek(0, IGSeekOrigin.SeekBegin); // go to a file start
+				stream.Seek(0, IGSeekOrigin.BEGIN); // go to a file start
 				
 				string str = get_next_line(stream);
 				// Any first line other than these three exact texts is taken as XPM_TYPE0 and read

@@ -75,7 +75,7 @@ namespace ImageFormats
 			// quote, which DecodePixels checks and steps over.
 			for(; selStr.Length == 0; selStr = get_line_of_symbols(Stream)){;}
 
-			return AsciiConverter.GetBytes(selStr);
+			return TextCodec.GetDefaultBytes(selStr);
 		}
 			
 		/// <summary>
@@ -159,10 +159,10 @@ namespace ImageFormats
 				long save_end_pos = Stream.Position;
 				// The line is re-read as one block from save_pos once its end is known. The
 				// position is then put back after the terminator.
-				Stream.Seek(save_pos, IGSeekOrigin.SeekBegin);
+				Stream.Seek(save_pos, IGSeekOrigin.BEGIN);
 				buffer = Stream.ReadBytes((int)(save_end_pos - save_pos) - diff);
-				result = AsciiConverter.GetString(buffer.Length, buffer, 0);
-				Stream.Seek(save_end_pos, IGSeekOrigin.SeekBegin);
+				result = TextCodec.GetDefaultString(buffer.Length, buffer, 0);
+				Stream.Seek(save_end_pos, IGSeekOrigin.BEGIN);
 			}
 			return result;
 		}
@@ -178,19 +178,19 @@ namespace ImageFormats
 			// Any character outside 0-9, A-F and a-f counts as 0, so hexaSymbols2('F', ' ') gives
 			// 0xF0 = 240. The #RGB parser relies on this to put a single digit in the high nibble.
 			byte res = 0;
-			byte tmp1 = AsciiConverter.GetBytes(symbol_1.ToString())[0];
-			byte tmp2 = AsciiConverter.GetBytes(symbol_2.ToString())[0];
+			byte tmp1 = TextCodec.GetDefaultBytes(symbol_1.ToString())[0];
+			byte tmp2 = TextCodec.GetDefaultBytes(symbol_2.ToString())[0];
 			if(tmp1 >= 0x30 && tmp1 <= 0x39)
 			{		//1st symbol is a digit
-				res = (byte)(tmp1 - AsciiConverter.GetBytes('0'.ToString())[0]);
+				res = (byte)(tmp1 - TextCodec.GetDefaultBytes('0'.ToString())[0]);
 			}
 			else if(tmp1 >= 0x41 && tmp1 <= 0x46)
 			{		//1st symbol is A to F
-				res = (byte)(tmp1 - AsciiConverter.GetBytes('A'.ToString())[0] + 10);
+				res = (byte)(tmp1 - TextCodec.GetDefaultBytes('A'.ToString())[0] + 10);
 			}
 			else if(tmp1 >= 0x61 && tmp1 <= 0x66)
 			{		//1st symbol is a to f
-				res = (byte)(tmp1 - AsciiConverter.GetBytes('a'.ToString())[0] + 10);
+				res = (byte)(tmp1 - TextCodec.GetDefaultBytes('a'.ToString())[0] + 10);
 			}
 			else
 				res = 0;
@@ -200,15 +200,15 @@ namespace ImageFormats
 
 			if(tmp2 >= 0x30 && tmp2 <= 0x39)
 			{		//2st symbol is a digit
-				res +=  (byte)(tmp2 - AsciiConverter.GetBytes('0'.ToString())[0]);
+				res +=  (byte)(tmp2 - TextCodec.GetDefaultBytes('0'.ToString())[0]);
 			}
 			else if(tmp2 >= 0x41 && tmp2 <= 0x46)
 			{		//2st symbol is A to F
-				res += (byte)(tmp2 - AsciiConverter.GetBytes('A'.ToString())[0] + 10);
+				res += (byte)(tmp2 - TextCodec.GetDefaultBytes('A'.ToString())[0] + 10);
 			}
 			else if(tmp2 >= 0x61 && tmp2 <= 0x66)
 			{		//2st symbol is a to f
-				res +=(byte)(tmp2 - AsciiConverter.GetBytes('a'.ToString())[0] + 10);
+				res +=(byte)(tmp2 - TextCodec.GetDefaultBytes('a'.ToString())[0] + 10);
 			}
 
 			return res;
@@ -227,7 +227,7 @@ namespace ImageFormats
 			// created.
 			XPM_Color res = new XPM_Color();
 			res.index = 0;
-			string str_s = AsciiConverter.GetString(symb.Length, symb, 0);
+			string str_s = TextCodec.GetDefaultString(symb.Length, symb, 0);
 			for(int i=0; i<tabl.nColors; i++)
 			{
 				if(tabl.Palettes[i].name.IndexOf(str_s) == 0)
@@ -262,7 +262,7 @@ namespace ImageFormats
 			byte[] s_color = new byte[block_size];
 			// A zero first byte in s_color means no previous pixel is cached, so the first pixel
 			// always goes through FindPaletteEntry.
-			ByteArrayUtil.Fill(s_color, 0);
+			Array.Clear(s_color, 0, s_color.Length);
 			temp_color.index = 0;
 			temp_color.color = new ImGearRGBQuad();
 			if(TAbLe.Type == XPM_Formats.XPM_TYPE0)
@@ -277,7 +277,7 @@ namespace ImageFormats
 
 			string next_line = get_line_of_symbols(igStream);
 			for(; next_line.Length == 0; next_line = get_line_of_symbols(igStream)){;}
-			byte[] next_data = AsciiConverter.GetBytes(next_line);
+			byte[] next_data = TextCodec.GetDefaultBytes(next_line);
 
 			for(int i=0; i<igPage.DIB.Height; i++)
 			{
@@ -287,7 +287,7 @@ namespace ImageFormats
 
 				if(TAbLe.Type != XPM_Formats.XPM_TYPE2)
 				{
-					if(next_data[0] != (AsciiConverter.GetBytes('"'.ToString()))[0])
+					if(next_data[0] != (TextCodec.GetDefaultBytes('"'.ToString()))[0])
 					{
 						ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "One of first byte in pixel data strings is invalid.");
 					}
@@ -303,7 +303,7 @@ namespace ImageFormats
 
 				int bit_cnt = 0;
 				int byte_cnt = 0;
-				ByteArrayUtil.Fill(temp_data, 0);
+				Array.Clear(temp_data, 0, temp_data.Length);
 				for(int j=0; j<igPage.DIB.Width; j++)
 				{
 					for(int h=0; h<(int)block_size; h++)
@@ -396,7 +396,7 @@ namespace ImageFormats
 			XpmHeader TAbLe = new XpmHeader();
 			TAbLe.Read(igStream);
 			if (ReadMetaData)
-				TAbLe.SetMetadata(new ImGearMetadataTree(ImGearMetadataFormats.X11, (int)ImGearMetadataFormats.X11));
+				TAbLe.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.ImGearXPM, (int)ImGearMetadataFormats.ImGearXPM);
 			return TAbLe;
 		}
 
@@ -682,10 +682,10 @@ namespace ImageFormats
 
 			// The palette check below runs only when buffers are allocated; otherwise prepared is
 			// returned unchecked.
-			ConversionResult prepared = SavingParamsBuilder.Prepare(page, reqModifications, saveOptions, allocateBuffers);
+			ConversionResult prepared = RasterConversion.PrepareForSave(page, reqModifications, saveOptions, allocateBuffers);
 
 			// Can't handle RGB
-			if (allocateBuffers && prepared != null && prepared.Buffer.Palette == null)
+			if (allocateBuffers && prepared != null && prepared.ColorSpaceAttribs.Palette == null)
 				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Palette required for Indexed colorspace.");
 
 			return prepared;
@@ -698,7 +698,7 @@ namespace ImageFormats
 		/// <param name="cs">String to write.</param>
 		private void WriteBytes(EndianStream s, string cs)
 		{
-			byte[] b = AsciiConverter.GetBytes(cs);
+			byte[] b = TextCodec.GetDefaultBytes(cs);
 			s.WriteBytes(b);
 		}
 
@@ -778,7 +778,7 @@ namespace ImageFormats
             Codecs.FormatOptions frmtOptions)
 		{
 			// pre-save modifications
-			using (ConversionResult prepped = PrepareSavingParams(Page, frmtOptions, Compression, saveOptions))
+			using (ConversionResult prepped = GetSavingParams(Page, frmtOptions, Compression, saveOptions))
 			{
 				if (prepped == null)
 					ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", 44, (int)Compression);
@@ -798,11 +798,11 @@ namespace ImageFormats
 		{
 			// Up to 2 colors gives a 1-bit BlackAndWhite page, up to 256 an indexed page of
 			// BitDepth bits, and more an 8-8-8 RGB page. The Decoder chosen here must agree with
-			// the per-depth branches in DecodePixels. The CMYKK value is always replaced.
+			// the per-depth branches in DecodePixels. The CMYK value is always replaced.
 			XpmHeader TAbLe       = (XpmHeader)formatHeader;
 			ImGearRasterPage Page = null;
 			int[] PaletteDepth    = new int[]{1};
-			ImGearColorSpace ColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.CMYKK);
+			ImGearColorSpace ColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.CMYK);
 			
 			if(TAbLe.nColors <= 2)
 			{
@@ -827,12 +827,12 @@ namespace ImageFormats
 			Page = new ImGearRasterPage(TAbLe.Width, TAbLe.Height, ColorSpace, PaletteDepth, false);
 
 			// Create transparency for XPM page
-			if (ColorSpace.Value == (ImGearColorSpaceIDs)(ImGearColorSpaceIDs.Indexed) && ((FormatInfoBase)TAbLe).GetPalette() != null)
+			if (ColorSpace.Value == (ImGearColorSpaceIDs)(ImGearColorSpaceIDs.Indexed) && ((FormatInfoBase)TAbLe).Palette != null)
 			{
 				// GetPalette is non-null only when FillPalette ran, that is for 256 colors or
 				// fewer. If several entries are symbolic None, the last one sets the transparency;
 				// FillPalette has given them all the same color.
-				for(int ind=0; ind<TAbLe.nColors && ind < ((FormatInfoBase)TAbLe).GetPalette().Length; ind++)
+				for(int ind=0; ind<TAbLe.nColors && ind < ((FormatInfoBase)TAbLe).Palette.Length; ind++)
 				{
                     if(TAbLe.Palettes[ind].symbolic != null && StringCaseInsensitive(TAbLe.Palettes[ind].symbolic, STR_NONE))
                         Page.Transparency = new ImGearTransparency(TAbLe.Palettes[ind].color.Red, TAbLe.Palettes[ind].color.Green, TAbLe.Palettes[ind].color.Blue);
@@ -841,7 +841,7 @@ namespace ImageFormats
 
 			Page.DIB.ImageResolution    = TAbLe.Resolution;
 
-			Page.Metadata.Child = ((FormatInfoBase)TAbLe).GetMetadata();
+			Page.Metadata.Child = ((FormatInfoBase)TAbLe).Metadata;
 			return Page;
 		}
 
@@ -875,7 +875,7 @@ namespace ImageFormats
 					val[i] = val[i+1];
 				}
 				val[val.Length - 1] =  (byte)(igStream.ReadByte());
-				string res = AsciiConverter.GetString(comparator.Length, val, 0);
+				string res = TextCodec.GetDefaultString(comparator.Length, val, 0);
 				if(string.CompareOrdinal(res, comparator) == 0)
 					result = true;
 				
@@ -902,7 +902,7 @@ namespace ImageFormats
 			bool result = false;
 			int chars = 7;
 			byte[] d = new byte[chars];
-			ByteArrayUtil.Fill(d, 0);
+			Array.Clear(d, 0, d.Length);
 
 			if(igStream.Length > chars)
 			{
@@ -918,7 +918,7 @@ namespace ImageFormats
 				}
 				else if(d[0] == 0x23 && d[1] == 0x64 && d[2] == 0x65 &&  d[3] == 0x66 && d[4] == 0x69 && d[5] == 0x6E && d[6] == 0x65)
 				{
-					igStream.Seek(0, IGSeekOrigin.SeekBegin);
+					igStream.Seek(0, IGSeekOrigin.BEGIN);
 					const string compstr1 = "#define";
 					const string compstr2 = "format";
 					const int    stopAt  = 250;
@@ -983,16 +983,16 @@ namespace ImageFormats
 		/// </summary>
 		private void m_DecodeLine_1_BPP(ImGearRasterPage igPage, int iLine, byte[] data)
 		{
-			BilevelDib dib = (BilevelDib)igPage.DIB;
-			int[] IncomData = BitLineConverter.CreateBitArray(dib.Width);
-			BitLineConverter.UnpackBytesMSBFirst(data, 0, IncomData, dib.Width);
+			RunLengthDib dib = (RunLengthDib)igPage.DIB;
+			int[] IncomData = PixelStorage.CreateRowBuffer(dib.Width);
+			PixelStorage.a(data, 0, IncomData, dib.Width);
 			
-			dib.Lines[iLine] = BitLineConverter.PackBits(IncomData);
+			dib.RowRuns[iLine] = PixelStorage.CompactRow(IncomData);
 		}
 	
 		private void m_DecodeLine_2x_BPP(ImGearRasterPage igPage, int iLine, byte[] data)
 		{
-			RasterDib dib        = (RasterDib)igPage.DIB;
+			ArrayDIB dib        = (ArrayDIB)igPage.DIB;
 			ImGearArrayRef line  = dib.GetRaster(iLine);
 			byte[] byteArray     = (byte[])line.Content;
 
@@ -1003,7 +1003,7 @@ namespace ImageFormats
 		
 		private void m_DecodeLine_RGB(ImGearRasterPage igPage, int iLine, byte[] data)
 		{
-			RasterDib dib        = (RasterDib)igPage.DIB;
+			ArrayDIB dib        = (ArrayDIB)igPage.DIB;
 			ImGearArrayRef line  = dib.GetRaster(iLine);
 			byte[] byteArray     = (byte[])line.Content;
 
@@ -1011,8 +1011,8 @@ namespace ImageFormats
 				byteArray[line.Offset + i] = data[i];
 			
 			// The row arrives as Blue, Green, Red per pixel. It goes through
-			// BitLineConverter.SwapBytes over Width pixels after the copy.
-			BitLineConverter.SwapBytes(byteArray, line.Offset, dib.Width);
+			// SwapBytes over Width pixels after the copy.
+			SwapBytes(byteArray, line.Offset, dib.Width);
 		}
 	}
 }

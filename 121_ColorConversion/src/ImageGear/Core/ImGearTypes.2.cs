@@ -231,7 +231,9 @@ namespace ImageGear.Core
 		YCC = YCbCr,
 		Luv = YUV,
 		P = CMY,
-		DIC = Extra
+		DIC = Extra,
+		// Indexed colour with alpha (Truevision TGA's attributes type 4), formed as RGBA is from RGB.
+		IndAlpha = (Alpha|Indexed)
 	}
 
 	/// <summary>

@@ -563,6 +563,13 @@ namespace ImageGear.Formats {
 		/// Only for Kodak format
 		/// </summary>
 		KODAK_RAW,
+		// The Interpress image encoding (part 023's reader); a new value, only its uniqueness matters.
+		INTERPRESS = 2302,
+		// The AFEX data format of NCR images (part 023's reader); a new value, only its uniqueness matters.
+		AFEX = 2305,
+		// Scitex CT's own name for no compression (part 023's writer maps it to NONE); a new value,
+		// only its uniqueness matters.
+		IG_COMP_NONE_CT = 2306,
 	};
 	
 	/// <summary>

@@ -60,5 +60,10 @@ namespace ImageGear.Formats
         // Named by the annotation module (160): the vector drawing format that its image marks embed; a new
         // value, only its uniqueness matters.
         IG_IO_IGA = 46,
+        // Formats of the extra raster codecs (part 023): new values, only their uniqueness matters
+        // (Interpress images; the BW fax files of FaxFormat; the ZSIG fax files of FaxCodec).
+        INTERPRESS = 2302,
+        BW = 2303,
+        ZSIG = 2304,
     }
 }

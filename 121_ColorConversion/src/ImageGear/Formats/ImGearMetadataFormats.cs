@@ -120,5 +120,15 @@ namespace ImageGear.Formats
         TIFFHeaderMetadata = 1059,
         TextInformationMetadata = 1060,
         TextRecordMetadata = 1061,
+        // Named by the extra raster formats (part 023).
+        ImGearINTERPRESS = (int)ImGearFormats.INTERPRESS,
+        BW = (int)ImGearFormats.BW,
+        FMT_ZSIG = (int)ImGearFormats.ZSIG,
+        // User-defined metadata (the BTR and Magic codecs of part 023); a new value, only its
+        // uniqueness matters.
+        UserData = 2399,
+        // Named by the extra raster formats (part 023).
+        ImGearSCI = (int)ImGearFormats.SCI,
+        ImGearMODCA = (int)ImGearFormats.MODCA,
     }
 }

@@ -1,0 +1,105 @@
+using System;
+using System.Reflection;
+using ImageGear.Core;
+using ImageGear.Formats;
+
+namespace ImageGear.Formats3.Tests
+{
+    // Pages are made through the core's licence check, which refuses here (no key). The tests begin
+    // behind it: a page is made from the core's array DIB and its page constructor by reflection,
+    // as a licensed program would hold it, and a format's steps after the page's creation (header,
+    // pixels) are asked of the format itself, as the core's page reader asks them.
+    internal static class Pages
+    {
+        internal const BindingFlags Any = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Static;
+        internal static readonly Assembly Core = typeof(ImGearDIB).Assembly;
+        internal static readonly Assembly Module = Assembly.Load("ImageFormats");
+        private static readonly Type EndianStream = Core.GetType("App.Metadata.EndianStream");
+
+        internal static ImGearRasterPage Make(int width, int height, ImGearColorSpaceIDs colorSpace, int[] depths)
+        {
+            Type arrayDib = Core.GetType("App.Metadata.ArrayDIB");
+            var dib = (ImGearDIB)Activator.CreateInstance(arrayDib, Any, null,
+                new object[] { width, height, new ImGearColorSpace(colorSpace), depths, true }, null);
+            ConstructorInfo ctor = typeof(ImGearRasterPage).GetConstructor(Any, null,
+                new[] { typeof(ImGearDIB), typeof(ImGearROI), typeof(ImGearMetadataHead), typeof(IImGearOrientation),
+                        typeof(IImGearDICOMDisplaySettings), typeof(ImGearColorProfile) }, null);
+            return (ImGearRasterPage)ctor.Invoke(new object[] { dib, null, new ImGearMetadataHead(), null, null, null });
+        }
+
+        // The format list's own store: what Filters.Add (behind the licence check) puts a format into.
+        internal static void Registered(IImGearFormat format, Action action)
+        {
+            var formats = (System.Collections.ArrayList)typeof(ImGearFileFilters).GetProperty("Formats", Any)
+                .GetValue(ImGearFileFormats.Filters);
+            formats.Insert(0, format);
+            try { action(); }
+            finally { formats.Remove(format); }
+        }
+
+        internal static IImGearFormat Format(string typeName)
+        {
+            return (IImGearFormat)Activator.CreateInstance(Module.GetType(typeName, true), true);
+        }
+
+        // The core's stream over bytes (EndianStream.OpenBytes), as the format list hands it to a format.
+        internal static object Stream(byte[] bytes)
+        {
+            return EndianStream.GetMethod("OpenBytes", Any).Invoke(null, new object[] { bytes });
+        }
+
+        private static object Call(object target, string name, params object[] args)
+        {
+            try
+            {
+                foreach (MethodInfo method in target.GetType().GetMethods(Any))
+                    if (method.Name == name && method.GetParameters().Length == args.Length)
+                        return method.Invoke(target, args);
+            }
+            catch (TargetInvocationException e)
+            {
+                throw e.InnerException;
+            }
+            throw new MissingMethodException(target.GetType().Name, name);
+        }
+
+        // What the core's format list and page reader do: the format detects its file (setting the
+        // stream's byte order, from the start again after it), and once the page is created the format
+        // decodes the header, the page gets the header's palette, and the format decodes the pixels.
+        // created: what the format's page creation leaves in the header for the pixel decoding.
+        internal static void Read(IImGearFormat format, byte[] bytes, ImGearRasterPage page, Action<object> created = null)
+        {
+            object stream = Stream(bytes);
+            Call(format, "CanBeDetected", stream);
+            stream.GetType().GetProperty("Position", Any).SetValue(stream, 0L);
+            object header = Call(format, "DecodeHeader", stream, 0, false, Call(format, "GetOptions"));
+            if (created != null)
+                created(header);
+            var palette = (ImGearRGBQuad[])header.GetType().GetProperty("Palette", Any).GetValue(header);
+            if (palette != null && palette.Length > 0)
+                page.DIB.Palette = palette;
+            Call(format, "DecodePixels", page, stream, header);
+        }
+
+        // The page header the format reads from its file: the page it would create.
+        internal static object Header(IImGearFormat format, byte[] bytes)
+        {
+            return Call(format, "DecodeHeader", Stream(bytes), 0, false, Call(format, "GetOptions"));
+        }
+
+        internal static byte[] Pixels(ImGearRasterPage page)
+        {
+            var rows = new System.Collections.Generic.List<byte>();
+            for (int y = 0; y < page.DIB.Height; y++)
+            {
+                ImGearArrayRef row = page.DIB.GetRaster(y);
+                var content = (byte[])row.Content;
+                // Channels up to 8 bits deep are held a byte each.
+                int length = page.DIB.Width * page.DIB.ChannelCount;
+                for (int i = 0; i < length; i++)
+                    rows.Add(content[row.Offset + i]);
+            }
+            return rows.ToArray();
+        }
+    }
+}
