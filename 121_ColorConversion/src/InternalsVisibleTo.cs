@@ -17,3 +17,5 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("ImageGear.ART")]
 // The DICOM format add-on (part 093).
 [assembly: InternalsVisibleTo("ImageGear.Formats.DICOM")]
+// The Office rendering add-on (part 186).
+[assembly: InternalsVisibleTo("ImageGear.Formats.Office")]

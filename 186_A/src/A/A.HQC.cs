@@ -43,7 +43,7 @@ namespace A
         private readonly IDictionary<int, VVC> numbering = new Dictionary<int, VVC>(10);
 
         private PlaceholderShape placeholder;
-        private ORC fillStyle;
+        private ElementFill fillStyle;
 
         private ShapeTypeValues? presetShape;
         private AdjustValueList adjustValues;
@@ -399,7 +399,7 @@ namespace A
 
                 if (fillStyle != null)
                 {
-                    fillStyle.J(style.FillReference);
+                    fillStyle.SetFill(style.FillReference);
                 }
             }
 
@@ -490,14 +490,14 @@ namespace A
                 // same properties sets it to null.
                 if (element is NoFill)
                 {
-                    fillStyle.J((NoFill)element);
+                    fillStyle.SetFill((NoFill)element);
                     continue;
                 }
 
                 var solidFill = element as SolidFill;
                 if (solidFill != null)
                 {
-                    fillStyle.J(solidFill);
+                    fillStyle.SetFill(solidFill);
                     continue;
                 }
 
@@ -523,7 +523,7 @@ namespace A
                 var gradFill = element as GradientFill;
                 if (gradFill != null)
                 {
-                    fillStyle.J(gradFill);
+                    fillStyle.SetFill(gradFill);
                 }
             }
         }
@@ -620,7 +620,7 @@ namespace A
                     Brush fillBrush = null;
                     if (fillStyle != null)
                     {
-                        XWC fill = fillStyle.G;
+                        XWC fill = fillStyle.FillStyle;
                         switch (c.Fill)
                         {
                             case PathFillModeValues.None:
@@ -641,7 +641,7 @@ namespace A
                                 fillBrush = fill.HB(AB.L, boundingBox, angle, -1.0, 0.65);
                                 break;
                             default:
-                                fillBrush = fillStyle.I(AB.L, boundingBox, angle);
+                                fillBrush = fillStyle.CreateBrush(AB.L, boundingBox, angle);
                                 break;
                         }
                     }

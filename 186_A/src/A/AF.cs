@@ -886,7 +886,7 @@ namespace A
 			Y.BoundingBox.G = 0.0;
 			Y.BoundingBox.H = AB.K.U.Width;
 			Y.BoundingBox.I = AB.K.U.Height;
-			ORC fill = null;
+			ElementFill fill = null;
 			if (background.BackgroundProperties != null)
 			{
 				IEnumerator<OpenXmlElement> enumerator = background.BackgroundProperties.Elements().GetEnumerator();
@@ -905,7 +905,7 @@ namespace A
 						// wins. A picture fill is applied immediately, as it is found.
 						if (current is DocumentFormat.OpenXml.Drawing.SolidFill || current is DocumentFormat.OpenXml.Drawing.GradientFill)
 						{
-							fill = new ORC(current);
+							fill = new ElementFill(current);
 						}
 					}
 				}
@@ -923,12 +923,12 @@ namespace A
 			{
 				uint styleIndex = (uint)(background.BackgroundStyleReference.Index ?? (UInt32Value)0u);
 				fill = AB.L.R(styleIndex);
-				fill.J(background.BackgroundStyleReference);
+				fill.SetFill(background.BackgroundStyleReference);
 			}
 			if (fill != null)
 			{
 				NPD bounds = new NPD(0.0, 0.0, Y.BoundingBox.H, Y.BoundingBox.I);
-				System.Windows.Media.Brush brush = fill.I(AB.L, new System.Windows.Rect(Y.BoundingBox.F, Y.BoundingBox.G, Y.BoundingBox.H, Y.BoundingBox.I), ShapeTransform != null ? ShapeTransform.RotationAngle : 0.0);
+				System.Windows.Media.Brush brush = fill.CreateBrush(AB.L, new System.Windows.Rect(Y.BoundingBox.F, Y.BoundingBox.G, Y.BoundingBox.H, Y.BoundingBox.I), ShapeTransform != null ? ShapeTransform.RotationAngle : 0.0);
 				MXC shapeFill = MXC.HE(Y.BindingElement.SP, null, bounds, brush);
 				Y.CF(shapeFill);
 			}

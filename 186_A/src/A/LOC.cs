@@ -52,10 +52,10 @@ namespace A
             {
                 // A Shape's transform is read from its parent, other elements from themselves.
                 DocumentFormat.OpenXml.OpenXmlElement sourceElement = element is DocumentFormat.OpenXml.Vml.Shape ? element.Parent : element;
-                MPC transform = new MPC(Document.ShapeTypeStorage, sourceElement);
+                VmlCoordinateTransform transform = new VmlCoordinateTransform(Document.ShapeTypeStorage, sourceElement);
 
-                Size = transform.C(Size);
-                Pos = transform.C(Pos);
+                Size = transform.Transform(Size);
+                Pos = transform.Transform(Pos);
             }
             // A child shape's position is offset by its base element's position, after the
             // coordinate transform is applied.

@@ -15,7 +15,7 @@ namespace A
         private readonly int columnCount;
         private readonly int rowCount;
         private KYC options;
-        private ORC fillStyle;
+        private ElementFill fillStyle;
         private BlipFill blip;
         /// <summary>
         /// The fill style starts from the context's default, and fill elements in the table
@@ -28,7 +28,7 @@ namespace A
             this.rowCount = rowCount;
             FillStyle = this.context.L.S();
         }
-        public ORC FillStyle
+        public ElementFill FillStyle
         {
             get { return fillStyle; }
 
@@ -215,7 +215,7 @@ namespace A
 
                         if (noFill != null)
                         {
-                            FillStyle.J(noFill);
+                            FillStyle.SetFill(noFill);
                         }
                         else
                         {
@@ -223,7 +223,7 @@ namespace A
 
                             if (solidFill != null)
                             {
-                                FillStyle.J(solidFill);
+                                FillStyle.SetFill(solidFill);
                             }
                             else
                             {
@@ -231,7 +231,7 @@ namespace A
 
                                 if (gradientFill != null)
                                 {
-                                    FillStyle.J(gradientFill);
+                                    FillStyle.SetFill(gradientFill);
                                 }
                                 else
                                 {

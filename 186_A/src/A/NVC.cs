@@ -198,7 +198,7 @@ namespace A
                             }
                             else if (firstSetter.Property.Name == UMC.R.Name)
                             {
-                                result.Setters.Add(POC.I(firstSetter, secondSetter));
+                                result.Setters.Add(ParagraphBorders.Resolve(firstSetter, secondSetter));
                             }
                             else if (!secondSetter.IsToggleProperty || secondSetter.IsDirectFormatting ||
                                      secondSetter.IsOff != firstSetter.IsOff)
@@ -638,7 +638,7 @@ namespace A
 
         public void HB(W.TableBorders borders, FlowDirection flowDirection, ONC context)
         {
-            POC.H(borders, this, flowDirection, context);
+            ParagraphBorders.ApplyTableBorders(borders, this, flowDirection, context);
         }
 
         public void HB(W.TableCellBorders borders, FlowDirection flowDirection, ONC context)

@@ -39,7 +39,7 @@ namespace A
 
     private RMC m_fileInfo;
 
-    private PNC m_defaults;
+    private PresentationRenderingContext m_defaults;
 
     private FXC m_formatter;
 
@@ -52,7 +52,7 @@ namespace A
       m_pages = new List<JWD>();
       m_styles = new ResourceDictionary();
       m_listStyles = new ResourceDictionary();
-      Defaults = new PNC();
+      Defaults = new PresentationRenderingContext();
       m_settings = new NWC();
       m_overrideSettings = new OWC();
       m_formatter = new FXC(this);
@@ -104,7 +104,7 @@ namespace A
       }
     }
 
-    public PNC Defaults
+    public PresentationRenderingContext Defaults
     {
       get
       {
@@ -218,7 +218,7 @@ namespace A
         // The clone opens a package over its own cloned stream. Disposing either instance then
         // leaves the other's package open.
         read.WordDocument = WordprocessingDocument.Open(read.m_storage.Stream, read.IsEditable = IsEditable);
-        read.FileInfo = FileInfo.Clone();
+        read.FileInfo = FileInfo.C();
         // Clone reads settings, lists and styles again from its own copy of the storage.
         // InitGlobals is not called, so the static defaults from the last Read stay in effect.
         read.ReadSettings(m_overrideSettings);

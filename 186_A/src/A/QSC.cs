@@ -41,7 +41,7 @@ namespace A
                 Path path = FindPath(shapeType);
                 if (path != null)
                 {
-                    MPC transform = new MPC(context.ShapeTypeStorage, element);
+                    VmlCoordinateTransform transform = new VmlCoordinateTransform(context.ShapeTypeStorage, element);
                     System.Nullable<Rect> textBox = GetTextBoxRect(path, transform);
                     if (textBox.HasValue)
                     {
@@ -56,9 +56,9 @@ namespace A
             // set, the style values are used as they stand.
             if (!shapeStyle.F && element.Parent != null)
             {
-                MPC parentTransform = new MPC(context.ShapeTypeStorage, element.Parent);
-                size = parentTransform.C(size);
-                position = parentTransform.C(position);
+                VmlCoordinateTransform parentTransform = new VmlCoordinateTransform(context.ShapeTypeStorage, element.Parent);
+                size = parentTransform.Transform(size);
+                position = parentTransform.Transform(position);
             }
             return new Rect(position.X, position.Y, size.Width, size.Height);
         }
@@ -98,7 +98,7 @@ namespace A
             return numbers;
         }
 
-        private System.Nullable<Rect> GetTextBoxRect(Path path, MPC transform)
+        private System.Nullable<Rect> GetTextBoxRect(Path path, VmlCoordinateTransform transform)
         {
             if (path != null && path.TextboxRectangle != null)
             {
@@ -127,7 +127,7 @@ namespace A
                 {
                     // The two parsed corners are transformed separately, and Rect normalizes them.
                     // Swapped corners therefore still give a non-negative width and height.
-                    return new System.Nullable<Rect>(new Rect(transform.C(new Point(numbers[0], numbers[1])), transform.C(new Point(numbers[2], numbers[3]))));
+                    return new System.Nullable<Rect>(new Rect(transform.Transform(new Point(numbers[0], numbers[1])), transform.Transform(new Point(numbers[2], numbers[3]))));
                 }
             }
             return null;

@@ -203,7 +203,7 @@ namespace A
 			{
 				MXC background = MXC.HE( Y.BindingElement.SP, null, ShapeTransform.BoundingBox, null );
 				System.Windows.Rect bounds = new System.Windows.Rect( ShapeTransform.BoundingBox.F, ShapeTransform.BoundingBox.G, ShapeTransform.BoundingBox.H, ShapeTransform.BoundingBox.I );
-				background.FD = m_Properties.FillStyle.I( AB.L, bounds, 0d );
+				background.FD = m_Properties.FillStyle.CreateBrush( AB.L, bounds, 0d );
 				Y.CF( background );
 			}
 

@@ -7,6 +7,8 @@ using DocumentFormat.OpenXml.Presentation;
 using Color = System.Windows.Media.Color;
 using GradientStop = DocumentFormat.OpenXml.Drawing.GradientStop;
 using Point = System.Windows.Point;
+using HslColor = DocumentFormat.OpenXml.Drawing.HslColor;
+using ColorType = DocumentFormat.OpenXml.Drawing.ColorType;
 
 namespace A
 {

@@ -657,7 +657,12 @@ namespace ImageGear.Core
         NOT_FOUND,
         // Named by 025 (scanner): a scanner that is not ready. The TWAIN module reports device conditions as
         // TWAIN_FAILURE, so nothing raises it; a new value, only uniqueness matters.
-        ScannerNotReady
+        ScannerNotReady,
+        // Named by the Office add-on (186): an edit that its document pages do not support, a page whose
+        // document was laid out again, and a pagination that failed.
+        UnsupportedModel,
+        ImGearErrorVectorPageObsolete,
+        ImGearErrorWordDocPaginationError
 
     };
 

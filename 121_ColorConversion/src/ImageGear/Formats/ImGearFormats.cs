@@ -65,5 +65,8 @@ namespace ImageGear.Formats
         INTERPRESS = 2302,
         BW = 2303,
         ZSIG = 2304,
+        // Named by the Office add-on (186): its presentation format; a new value, only its uniqueness matters
+        // (taken from 2401 up so that other additions do not meet it).
+        OfficePPTX = 2401,
     }
 }

@@ -1,7 +1,7 @@
 using System.Collections.Generic;
 using System.Windows;
 using DocumentFormat.OpenXml.Wordprocessing;
-using MVC;
+using static Drarivan.ImageGearOfficeSdk.OOXML.MVC;
 
 namespace Drarivan.ImageGearFormatsOfficeSdk
 {

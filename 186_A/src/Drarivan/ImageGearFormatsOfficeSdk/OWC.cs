@@ -1,6 +1,6 @@
 using System.Windows;
 using System.Windows.Media;
-using MVC;
+using static Drarivan.ImageGearOfficeSdk.OOXML.MVC;
 
 namespace Drarivan.ImageGearFormatsOfficeSdk
 {

@@ -50,7 +50,7 @@ namespace Drarivan.ImagingSlocx
             this.EndY = this.StartY + this.Height;
 
             // Initialize PPT Shape's Formula Evaluation System
-            this.Formula = new ShapeFormula(this.Width, this.Height);
+            this.Formula = new TRC(this.Width, this.Height);
 
             // Note the group shape transform (Panel) also affect the path transform of its containing shapes.
             // As result, if the transform is included a mirror effect, the path transform as well as becoming mirror image.
@@ -99,7 +99,7 @@ namespace Drarivan.ImagingSlocx
 
         protected double EndY { get; private set; }
 
-        protected ShapeFormula Formula { get; private set; }
+        protected TRC Formula { get; private set; }
 
         protected abstract ICollection<PresentationLine> PopulateLines(
             ICollection<PathStreamItem> lines);
@@ -120,7 +120,7 @@ namespace Drarivan.ImagingSlocx
                     API.ShapeGuide sg = element as API.ShapeGuide;
                     if (sg != null)
                     {
-                        this.Formula.AddFormula(sg.Name, sg.Formula);
+                        this.Formula.D(sg.Name, sg.Formula);
                     }
                 }
             }
@@ -138,12 +138,12 @@ namespace Drarivan.ImagingSlocx
         /// </summary>
         protected double ConvertX(string fromula)
         {
-            return this.StartX + this.Formula.Evaluate(fromula);
+            return this.StartX + this.Formula.E(fromula);
         }
 
         protected double ConvertY(string fromula)
         {
-            return this.StartY + this.Formula.Evaluate(fromula);
+            return this.StartY + this.Formula.E(fromula);
         }
 
         /// <summary>

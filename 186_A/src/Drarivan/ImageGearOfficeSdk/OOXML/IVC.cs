@@ -58,7 +58,7 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
         {
             base.Y();
 
-            MPC pathConverter = new MPC(Document.ShapeTypeStorage, _vmlShape);
+            VmlCoordinateTransform pathConverter = new VmlCoordinateTransform(Document.ShapeTypeStorage, _vmlShape);
 
             _offsetX = _offsetY = 0.0;
 
@@ -297,7 +297,7 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
         /// Formulas come from the shape, falling back to its shape type, which then gets an extra
         /// value set to 1.0 before evaluation.
         /// </summary>
-        private PUC CreateShapePath(string ePath, MPC pathConverter)
+        private PUC CreateShapePath(string ePath, VmlCoordinateTransform pathConverter)
         {
             QMC shapeFormula = FRC.C(_vmlShape, Attributes);
             if (shapeFormula == null)
@@ -314,7 +314,7 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
         }
 
         [SuppressMessage("Microsoft.Maintainability", "CA1502:AvoidExcessiveComplexity", Justification = "Impossible to reduce the complexity, this code is easy to understand.")]
-        private PUC CreateShapePath(BYC path, MPC pathConverter)
+        private PUC CreateShapePath(BYC path, VmlCoordinateTransform pathConverter)
         {
             // Walks the path tokens: a command token selects the mode, then number tokens supply
             // coordinates until the end marker.
@@ -377,7 +377,7 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
                         if (previousCommand != null && previousCommand == BYC.AYC.A)
                         {
                             //MoveTo
-                            Point move = pathConverter.C(position);
+                            Point move = pathConverter.Transform(position);
 
                             move = EB(move);
                             shapePath.SD(_offsetX + move.X, _offsetY + move.Y, true);
@@ -385,11 +385,11 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
                         else if (previousCommand != null && previousCommand == BYC.AYC.B)
                         {
                             //Line
-                            Point line = pathConverter.C(position);
+                            Point line = pathConverter.Transform(position);
 
                             Point newLine = EB(line);
                             shapePath.YG(_offsetX + newLine.X, _offsetY + newLine.Y, true);
-                            AddArrowLine(pathConverter.C(previousPoint), line.X, line.Y);
+                            AddArrowLine(pathConverter.Transform(previousPoint), line.X, line.Y);
                         }
                         else if (previousCommand != null && previousCommand == BYC.AYC.G)
                         {
@@ -397,11 +397,11 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
                             position.X += previousPoint.X;
                             position.Y += previousPoint.Y;
 
-                            Point line = pathConverter.C(position);
+                            Point line = pathConverter.Transform(position);
 
                             Point newLine = EB(line);
                             shapePath.YG(_offsetX + newLine.X, _offsetY + newLine.Y, true);
-                            AddArrowLine(pathConverter.C(previousPoint), line.X, line.Y);
+                            AddArrowLine(pathConverter.Transform(previousPoint), line.X, line.Y);
                         }
                         // The previous point is kept in path units, so relative lines and arrow
                         // segments are converted from it each time.
@@ -447,7 +447,7 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
 
         private void ApplyRotationInHead(double left, double top)
         {
-            MPC pathConverter = new MPC(Document.ShapeTypeStorage, _vmlShape.Parent);
+            VmlCoordinateTransform pathConverter = new VmlCoordinateTransform(Document.ShapeTypeStorage, _vmlShape.Parent);
 
             Point leftTop = new Point(left, top);
             Point rightBottom = new Point(leftTop.X + Attributes.D,
@@ -458,7 +458,7 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
             // When F is false the centre is converted through the parent's coordinate space before
             // use as the pivot.
             if (!Attributes.F)
-                rotationPoint = pathConverter.C(rotationPoint);
+                rotationPoint = pathConverter.Transform(rotationPoint);
 
             string flip = Attributes.X;
             if (!string.IsNullOrEmpty(flip))

@@ -25,7 +25,7 @@ namespace ImageGear.Formats.Office
             sheetIndex = -1;
             bookDocument = document;
             sheetIndex = index;
-            base.VB = page.DIB;
+            base.InternalDIB = page.DIB;
             isStandalone = false;
             // A page created without a book keeps the given render page, because it has no way to
             // rebuild it.
@@ -35,7 +35,7 @@ namespace ImageGear.Formats.Office
             }
         }
 
-        internal override WO SB
+        internal WO SB
         {
             get
             {
@@ -52,7 +52,7 @@ namespace ImageGear.Formats.Office
             }
         }
 
-        internal override ImGearVectorPage UB
+        internal ImGearVectorPage UB
         {
             get
             {
@@ -108,7 +108,7 @@ namespace ImageGear.Formats.Office
             }
             catch (LRC.IGExcelPaginationException e)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.InternalAssertion, e.Message);
+                ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, e.Message);
             }
             // A null result comes from a page with no book or no sheet index.
             if (pages == null)
@@ -132,7 +132,7 @@ namespace ImageGear.Formats.Office
             return igearRasterPage;
         }
 
-        public override ImGearRasterPage Rasterize(int bitDepth, int resolutionX, int resolutionY)
+        public ImGearRasterPage Rasterize(int bitDepth, int resolutionX, int resolutionY)
         {
             ImGearRasterPage igearRasterPage = null;
             if (renderPage == null)
@@ -161,7 +161,7 @@ namespace ImageGear.Formats.Office
             return igearRasterPage;
         }
 
-        internal override ImGearRasterPage LB(int bitDepth, double resolutionX, double resolutionY)
+        internal ImGearRasterPage LB(int bitDepth, double resolutionX, double resolutionY)
         {
             ImGearRasterPage igearRasterPage = null;
             if (renderPage == null)
@@ -189,22 +189,22 @@ namespace ImageGear.Formats.Office
             return igearRasterPage;
         }
 
-        internal override void IB(SO operation)
+        internal override void AcceptCrop(global::App.Metadata.IBoundedObject operation)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.NotImplemented, JZC.B(4876));
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, JZC.B(4876));
         }
 
-        internal override void KB(UO operation)
+        internal override void AcceptRotate(global::App.Metadata.IRotationSettings operation)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.NotImplemented, JZC.B(4989));
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, JZC.B(4989));
         }
 
-        internal override void OB(int left, int top, int width, int height)
+        internal override void SetClipBounds(int left, int top, int width, int height)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.NotImplemented, JZC.B(5106));
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, JZC.B(5106));
         }
 
-        internal override void JB(PO operation)
+        internal override void AcceptDraw(global::App.Metadata.IRenderContext operation)
         {
             if (renderPage == null)
             {
@@ -212,18 +212,18 @@ namespace ImageGear.Formats.Office
             }
             if (renderPage != null)
             {
-                renderPage.JB(operation);
+                renderPage.AcceptDraw(operation);
             }
         }
 
-        internal override void EB(ImGearDocument document)
+        internal void EB(ImGearDocument document)
         {
-            base.EB(document);
+            base.AssignDocument(document);
         }
 
-        internal override void FB()
+        internal void FB()
         {
-            base.FB();
+            base.ClearDocument();
             // A detached page can no longer load its render page from the book.
             sheetIndex = -1;
         }
@@ -234,7 +234,7 @@ namespace ImageGear.Formats.Office
             {
                 RPC rpc = bookDocument.Y(sheetIndex);
                 renderPage = new MKD(rpc.SvgDocument);
-                base.VB = renderPage.DIB;
+                base.InternalDIB = renderPage.DIB;
             }
         }
     }

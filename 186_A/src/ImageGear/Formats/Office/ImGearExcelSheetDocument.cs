@@ -21,7 +21,7 @@ namespace ImageGear.Formats.Office
 
         #region Ctors
 
-        internal ImGearExcelSheetDocument(ImGearExcelBookDocument parent, int sheet, A.RPC[] pages, System.Windows.Size pageSize, ImGearExcelPageOrder pageOrder)
+        internal ImGearExcelSheetDocument(ImGearExcelBookDocument parent, int sheet, RPC[] pages, System.Windows.Size pageSize, ImGearExcelPageOrder pageOrder)
         {
             m_Parent = parent;
             m_Sheet = sheet;
@@ -75,14 +75,14 @@ namespace ImageGear.Formats.Office
             {
                 Size pSize = new Size(this.PageWidth, this.PageHeight);
                 int count = 0;
-                A.RPC[] pages = m_Parent.X(m_Sheet, m_PageOrder, ref pSize, out count);
+                RPC[] pages = m_Parent.X(m_Sheet, m_PageOrder, ref pSize, out count);
                 sheetDocument = new ImGearExcelSheetDocument(m_Parent, m_Sheet, pages, pSize, m_PageOrder);
             }
 
             return sheetDocument;
         }
 
-        internal void RegenerateSvgPage(A.RPC svgPage)
+        internal void RegenerateSvgPage(RPC svgPage)
         {
             if (m_Parent != null)
             {
@@ -93,14 +93,14 @@ namespace ImageGear.Formats.Office
             }
         }
 
-        private void PreloadPages(A.RPC[] pages)
+        private void PreloadPages(RPC[] pages)
         {
             ImGearDocumentPageArray array = new ImGearDocumentPageArray();
             array.B = this;
 
             if (pages.Length != 0)
             {
-                foreach (A.RPC svgPage in pages)
+                foreach (RPC svgPage in pages)
                 {
                     ImGearExcelSheetPage page = new ImGearExcelSheetPage(this, svgPage, new A.MKD(svgPage.SvgDocument));
                     array.Add(page);

@@ -4,7 +4,6 @@ using System.Windows;
 using DocumentFormat.OpenXml.Presentation;
 using DocumentFormat.OpenXml.Packaging;
 using ImGearPresentation;
-using IO=ImageGear.Core.Internal.IO;
 using Core=ImageGear.Core;
 
 

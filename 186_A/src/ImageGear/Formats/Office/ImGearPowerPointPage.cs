@@ -3,7 +3,6 @@ using DocumentFormat.OpenXml.Packaging;
 using DocumentFormat.OpenXml.Presentation;
 using System.IO.Packaging;
 using ImGearPresentation;
-using IO=ImageGear.Core.Internal.IO;
 using Core=ImageGear.Core;
 
 
@@ -23,17 +22,17 @@ namespace ImageGear.Formats.Office
 			// detached.
 			m_Index = -1;
 			m_Page = page;
-			base.VB = m_Page.DIB;
+			base.InternalDIB = m_Page.DIB;
 			m_Index = index;
 		}
-		internal override A.WO SB
+		internal A.WO SB
 		{
 			get
 			{
 				return m_Page.SB;
 			}
 		}
-		internal override Core.ImGearVectorPage UB
+		internal Core.ImGearVectorPage UB
 		{
 			get
 			{
@@ -49,7 +48,7 @@ namespace ImageGear.Formats.Office
 		{
 			return m_Page.Rasterize();
 		}
-		public override Core.ImGearRasterPage Rasterize( int bitDepth, int resolutionX, int resolutionY )
+		public Core.ImGearRasterPage Rasterize( int bitDepth, int resolutionX, int resolutionY )
 		{
 			// The requested bitDepth is ignored, and the result is always 24-bit.
 			return m_Page.Rasterize(24 , resolutionX, resolutionY);
@@ -58,7 +57,7 @@ namespace ImageGear.Formats.Office
 		{
 			return m_Page.EC(resolutionX, resolutionY);
 		}
-		internal override Core.ImGearRasterPage LB(int bitDepth, double resolutionX, double resolutionY)
+		internal Core.ImGearRasterPage LB(int bitDepth, double resolutionX, double resolutionY)
 		{
 			return m_Page.LB(bitDepth, resolutionX, resolutionY);
 		}
@@ -67,29 +66,29 @@ namespace ImageGear.Formats.Office
 			// Region rasterizing is also fixed at 24 bits.
 			return m_Page.EC(origin, size, resolutionX, resolutionY, 24);
 		}
-		internal override void IB( A.SO value )
+		internal override void AcceptCrop(global::App.Metadata.IBoundedObject value)
 		{
-			Core.ImGearException.ThrowError( Core.ImGearErrorCodes.UnsupportedModel, A.JZC.B(18278));
+			Core.ImGearException.ThrowError( Core.ImGearErrorCodes.UnsupportedModel, IGPowerpoint.JZC.B(18278));
 		}
-		internal override void KB( A.UO value )
+		internal override void AcceptRotate(global::App.Metadata.IRotationSettings value)
 		{
-			Core.ImGearException.ThrowError( Core.ImGearErrorCodes.UnsupportedModel, A.JZC.B(18401));
+			Core.ImGearException.ThrowError( Core.ImGearErrorCodes.UnsupportedModel, IGPowerpoint.JZC.B(18401));
 		}
-		internal override void OB( int x, int y, int width, int height )
+		internal override void SetClipBounds( int x, int y, int width, int height )
 		{
-			Core.ImGearException.ThrowError( Core.ImGearErrorCodes.UnsupportedModel, A.JZC.B(18528));
+			Core.ImGearException.ThrowError( Core.ImGearErrorCodes.UnsupportedModel, IGPowerpoint.JZC.B(18528));
 		}
-		internal override void JB( A.PO target )
+		internal override void AcceptDraw(global::App.Metadata.IRenderContext target)
 		{
-			m_Page.JB( target );
+			m_Page.AcceptDraw( target );
 		}
-		internal override void EB( Core.ImGearDocument document )
+		internal void EB( Core.ImGearDocument document )
 		{
-			base.EB(document);
+			base.AssignDocument(document);
 		}
-		internal override void FB()
+		internal void FB()
 		{
-			base.FB();
+			base.ClearDocument();
 			m_Index = -1;
 		}
 	}

@@ -27,7 +27,7 @@ namespace ImageGear.Formats.Office
             this.firstPageIndex = firstPageIndex;
             this.pageCount = pageCount;
 
-            Size pageSize = this.document.Q;
+            Size pageSize = this.document.PageSize;
             Repaginate(pageSize.Width, pageSize.Height);
         }
 
@@ -47,7 +47,7 @@ namespace ImageGear.Formats.Office
         {
             get
             {
-                return document.Q.Width;
+                return document.PageSize.Width;
             }
         }
 
@@ -55,7 +55,7 @@ namespace ImageGear.Formats.Office
         {
             get
             {
-                return document.Q.Height;
+                return document.PageSize.Height;
             }
         }
         #endregion
@@ -66,7 +66,7 @@ namespace ImageGear.Formats.Office
         {
             // Works on a copy of the inner document so that the clone and this object each dispose
             // their own.
-            return new ImGearWordDocument(document.T(), firstPageIndex, pageCount);
+            return new ImGearWordDocument(document.Clone(), firstPageIndex, pageCount);
         }
 
         public void Repaginate(Double pageWidth, Double pageHeight)
@@ -77,7 +77,7 @@ namespace ImageGear.Formats.Office
             {
                 // A pagination failure becomes an ImageGear error; a null result leaves the
                 // existing pages unchanged.
-                pages = document.V(new Size(pageWidth, pageHeight));
+                pages = document.PaginateAll(new Size(pageWidth, pageHeight));
             }
             catch (TTC.IGWordPaginationException ex)
             {

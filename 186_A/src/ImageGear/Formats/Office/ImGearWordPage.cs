@@ -17,14 +17,14 @@ namespace ImageGear.Formats.Office
         {
             pageIndex = -1;
             this.page = page;
-            DIB = this.page.DIB;
+            InternalDIB = this.page.DIB;
 
             pageIndex = index;
         }
 
         public event EventHandler PageDestroyed;
 
-        internal override WO SB
+        internal WO SB
         {
             get
             {
@@ -32,7 +32,7 @@ namespace ImageGear.Formats.Office
             }
         }
 
-        internal override global::ImageGear.Core.ImGearVectorPage UB
+        internal global::ImageGear.Core.ImGearVectorPage UB
         {
             get
             {
@@ -53,7 +53,7 @@ namespace ImageGear.Formats.Office
         /// <summary>
         /// The bit depth argument is ignored; 24 bits is always passed on.
         /// </summary>
-        public override global::ImageGear.Core.ImGearRasterPage Rasterize(Int32 bitDepth, Int32 resolutionX, Int32 resolutionY)
+        public global::ImageGear.Core.ImGearRasterPage Rasterize(Int32 bitDepth, Int32 resolutionX, Int32 resolutionY)
         {
             return page.Rasterize(24, resolutionX, resolutionY);
         }
@@ -63,7 +63,7 @@ namespace ImageGear.Formats.Office
             return page.EC(resolutionX, resolutionY);
         }
 
-        internal override global::ImageGear.Core.ImGearRasterPage LB(Int32 bitDepth, Double resolutionX, Double resolutionY)
+        internal global::ImageGear.Core.ImGearRasterPage LB(Int32 bitDepth, Double resolutionX, Double resolutionY)
         {
             return page.LB(bitDepth, resolutionX, resolutionY);
         }
@@ -76,37 +76,37 @@ namespace ImageGear.Formats.Office
         /// <summary>
         /// These editing members always throw a page-obsolete error instead of changing the page.
         /// </summary>
-        internal override void IB(SO value)
+        internal override void AcceptCrop(global::App.Metadata.IBoundedObject value)
         {
-            global::ImageGear.Core.ImGearException.ThrowError(global::ImageGear.Core.ImGearErrorCodes.ImGearErrorVectorPageObsolete, global::A.JZC.B(11866));
+            global::ImageGear.Core.ImGearException.ThrowError(global::ImageGear.Core.ImGearErrorCodes.ImGearErrorVectorPageObsolete, global::IGPowerpoint.JZC.B(11866));
         }
 
-        internal override void KB(UO value)
+        internal override void AcceptRotate(global::App.Metadata.IRotationSettings value)
         {
-            global::ImageGear.Core.ImGearException.ThrowError(global::ImageGear.Core.ImGearErrorCodes.ImGearErrorVectorPageObsolete, global::A.JZC.B(11977));
+            global::ImageGear.Core.ImGearException.ThrowError(global::ImageGear.Core.ImGearErrorCodes.ImGearErrorVectorPageObsolete, global::IGPowerpoint.JZC.B(11977));
         }
 
-        internal override void OB(Int32 x, Int32 y, Int32 width, Int32 height)
+        internal override void SetClipBounds(Int32 x, Int32 y, Int32 width, Int32 height)
         {
-            global::ImageGear.Core.ImGearException.ThrowError(global::ImageGear.Core.ImGearErrorCodes.ImGearErrorVectorPageObsolete, global::A.JZC.B(12092));
+            global::ImageGear.Core.ImGearException.ThrowError(global::ImageGear.Core.ImGearErrorCodes.ImGearErrorVectorPageObsolete, global::IGPowerpoint.JZC.B(12092));
         }
 
-        internal override void JB(PO value)
+        internal override void AcceptDraw(global::App.Metadata.IRenderContext value)
         {
-            page.JB(value);
+            page.AcceptDraw(value);
         }
 
-        internal override void EB(global::ImageGear.Core.ImGearDocument document)
+        internal void EB(global::ImageGear.Core.ImGearDocument document)
         {
-            base.EB(document);
+            base.AssignDocument(document);
         }
 
         /// <summary>
         /// After base teardown the index is set to -1 and subscribers are told the page is gone.
         /// </summary>
-        internal override void FB()
+        internal void FB()
         {
-            base.FB();
+            base.ClearDocument();
 
             pageIndex = -1;
             if (PageDestroyed != null)

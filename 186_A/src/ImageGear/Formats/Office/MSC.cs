@@ -48,7 +48,7 @@ namespace ImageGear.Formats.Office
             // slide part it was given.
             using (PptPresentation ppt = new PptPresentation())
             {
-                if (!ppt.Open(file.FileName, false)) ImGearException.ThrowError(ImGearErrorCodes.EC_INVALIDFILE, "Invalid format");
+                if (!ppt.Open(file.FileName, false)) ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid format");
                 OfficeXmlDocument[] parts = ppt.GetSlides(slide, 1);
                 // A slide index out of range gives no parts and yields null, not an error.
                 if (parts == null || parts.Length < 1) return null;
@@ -56,14 +56,14 @@ namespace ImageGear.Formats.Office
             }
         }
         public override void SavePage(ImGearPage page, ImGearFile fileName, int slide, ImGearCompressions compression, ImGearSavingModes mode, ImGearSaveOptions saveOptions, ImGearFormatParams prms)
-        { ImGearException.ThrowError(ImGearErrorCodes.EC_UNEXPECTED, "SavePage for PPT doesn't supported."); }
+        { ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "SavePage for PPT doesn't supported."); }
 
         public override ImGearDocument LoadDocument(ImGearFile file, int pageFrom, int pageTo, ImGearIOProgress progress, ImGearFormatParams prms)
         {
             if (file == null) return null;
             // The presentation is not disposed here because the returned document keeps using it.
             PptPresentation ppt = new PptPresentation();
-            if (!ppt.Open(file.FileName, false)) ImGearException.ThrowError(ImGearErrorCodes.EC_INVALIDFILE, "Invalid format");
+            if (!ppt.Open(file.FileName, false)) ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid format");
             if (pageFrom < 0) pageFrom = 0;
             // A negative end means up to the last slide, counted from pageFrom; the result is
             // never below zero.
@@ -73,7 +73,7 @@ namespace ImageGear.Formats.Office
         }
 
         public override void SaveDocument(ImGearDocument doc, ImGearFile file, int pageFrom, ImGearCompressions compression, ImGearSavingModes mode, ImGearSaveOptions saveOptions, ImGearFormatParams prms)
-        { ImGearException.ThrowError(ImGearErrorCodes.EC_UNEXPECTED, "SaveDocument for PPT doesn't supported."); }
+        { ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "SaveDocument for PPT doesn't supported."); }
 
         public override bool IsCompressionAvailable(ImageGear.Core.ImGearPage page, ImGearCompressions compression, ImGearSaveOptions saveOptions)
         {
@@ -124,24 +124,24 @@ namespace ImageGear.Formats.Office
         { return null; }
         public override ImageGear.Core.ImGearPage LoadPage(ImGearFile file, int page, ImGearIOProgress progress, ImGearFormatParams prms)
         {
-            ImGearException.ThrowError(ImGearErrorCodes.EC_UNEXPECTED, "LoadPage for Excel doesn't supported.");
+            ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "LoadPage for Excel doesn't supported.");
             return null;
         }
         public override void SavePage(ImGearPage page, ImGearFile fileName, int pageNumber, ImGearCompressions compression, ImGearSavingModes mode, ImGearSaveOptions saveOptions, ImGearFormatParams prms)
-        { ImGearException.ThrowError(ImGearErrorCodes.EC_UNEXPECTED, "SavePage for Excel doesn't supported."); }
+        { ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "SavePage for Excel doesn't supported."); }
 
         public override ImGearDocument LoadDocument(ImGearFile file, int pageFrom, int pageTo, ImGearIOProgress progress, ImGearFormatParams prms)
         {
             if (file == null) return null;
             ExcelBook book = new ExcelBook();
-            if (!book.Open(file.FileName, false)) ImGearException.ThrowError(ImGearErrorCodes.EC_INVALIDFILE, "Invalid format");
+            if (!book.Open(file.FileName, false)) ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Invalid format");
 
             // Page bounds are passed through unchanged, with no defaults for negative values.
             return new ImGearExcelBookDocument(book, pageFrom, pageTo);
         }
 
         public override void SaveDocument(ImGearDocument doc, ImGearFile file, int pageFrom, ImGearCompressions compression, ImGearSavingModes mode, ImGearSaveOptions saveOptions, ImGearFormatParams prms)
-        { ImGearException.ThrowError(ImGearErrorCodes.EC_UNEXPECTED, "SaveDocument for Excel doesn't supported."); }
+        { ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, "SaveDocument for Excel doesn't supported."); }
 
         public override bool IsCompressionAvailable(ImageGear.Core.ImGearPage page, ImGearCompressions compression, ImGearSaveOptions saveOptions)
         {

@@ -23,17 +23,17 @@ namespace ImageGear.Formats.Office
             new Dictionary<string, DrawingLib.TableStyleType>(2, StringComparer.OrdinalIgnoreCase);
         private bool _disposed;
         private Size _pageSize = Size.Empty;
-        private BetterStreamClass _stream;
+        private NOC _stream;
         private List<SlideClass> _style;
         private ResourceDictionary _styleMergeDictionary;
         private ResourceDictionary _styleResources;
         private PresentationDocumentBoundsClass _userBounds;
         private int _slideCount;
-        private TextListStyleClass _titleTextStyle;
-        private TextListStyleClass _otherTextStyle;
+        private TextListStyle _titleTextStyle;
+        private TextListStyle _otherTextStyle;
         private DocumentFormat.OpenXml.Packaging.PresentationDocument _document;
         private Boolean _isEditable;
-        private FileInfoClass _fileInfo;
+        private RMC _fileInfo;
         private DefaultListClass _defaults;
         private SlideFormatterClass _slideFormatter;
 
@@ -76,17 +76,17 @@ namespace ImageGear.Formats.Office
             private set { _isEditable = value; }
         }
 
-        public TextListStyleClass TitleTextStyle
+        public TextListStyle TitleTextStyle
         {
             get { return _titleTextStyle; }
         }
 
-        public TextListStyleClass OtherTextStyle
+        public TextListStyle OtherTextStyle
         {
             get { return _otherTextStyle; }
         }
 
-        public FileInfoClass FileInfo
+        public RMC FileInfo
         {
             get { return _fileInfo; }
             private set { _fileInfo = value; }
@@ -281,7 +281,7 @@ namespace ImageGear.Formats.Office
                 // same flag.
                 newInstance.PresentationDocument = DocumentFormat.OpenXml.Packaging.PresentationDocument.Open(newInstance._stream.Stream, newInstance.IsEditable = IsEditable);
                 
-                newInstance.FileInfo = FileInfo.Clone();
+                newInstance.FileInfo = FileInfo.C();
 
                 // Only the presentation and the table styles are reloaded here.
                 // LoadDefaultTextStyle is not run for the clone.
@@ -313,9 +313,9 @@ namespace ImageGear.Formats.Office
                     _stream.Dispose();
                 }
                 
-                _stream = new BetterStreamClass(stream, false);
+                _stream = new NOC(stream, false);
                 PresentationDocument = DocumentFormat.OpenXml.Packaging.PresentationDocument.Open(_stream.Stream, IsEditable = makeEditable);
-                FileInfo = new FileInfoClass(stream);
+                FileInfo = new RMC(stream);
             }
             catch (FileFormatException)
             {
@@ -451,8 +451,8 @@ namespace ImageGear.Formats.Office
 
             // The same default text style feeds both instances. The boolean selects title or other
             // text.
-            _titleTextStyle = new TextListStyleClass(textStyle, false);
-            _otherTextStyle = new TextListStyleClass(textStyle, true);
+            _titleTextStyle = new TextListStyle(textStyle, false);
+            _otherTextStyle = new TextListStyle(textStyle, true);
 
             TextMetricsClass.LineSpacingScaling = 8;
         }

@@ -1,5 +1,6 @@
 using DocumentFormat.OpenXml.Spreadsheet;
 using ImageGear.Formats.Office.Spreadsheets;
+using IGBorderEdgeType = ImageGear.Formats.Office.Spreadsheets.IGBorderEdgeType;
 using System;
 using System.Collections.Generic;
 

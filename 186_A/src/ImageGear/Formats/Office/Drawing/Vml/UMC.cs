@@ -18,7 +18,7 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
 
     private static string defaultStyleId;
     private static int tableCounter;
-    private POC border;
+    private global::A.ParagraphBorders border;
     private List<LNC> rows;
     private MNC columnGrid;
 
@@ -32,7 +32,7 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
 
     #region PROPERTIES
 
-    public static readonly DependencyProperty R = DependencyProperty.Register( "Border", typeof( POC ), typeof( UMC ), new PropertyMetadata( null ) );
+    public static readonly DependencyProperty R = DependencyProperty.Register( "Border", typeof( global::A.ParagraphBorders ), typeof( UMC ), new PropertyMetadata( null ) );
     public static readonly DependencyProperty S = DependencyProperty.Register( "CellSpacing", typeof( double ), typeof( UMC ), new PropertyMetadata( 0d ) );
     public static readonly DependencyProperty T = DependencyProperty.Register( "HorizontalAlignment", typeof( TextAlignment ), typeof( UMC ), new PropertyMetadata( TextAlignment.Left ) );
     public static readonly DependencyProperty U = DependencyProperty.Register( JZC.B( 1201 ), typeof( DQC ), typeof( UMC ), new PropertyMetadata( null ) );
@@ -45,7 +45,7 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
       set { UMC.defaultStyleId = value; }
     }
 
-    public POC Border {
+    public global::A.ParagraphBorders Border {
       get { return this.border; }
       private set { this.border = value; }
     }
@@ -83,9 +83,9 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
           return;
         }
 
-        POC border = null;
+        global::A.ParagraphBorders border = null;
 
-        if( this.Style.Y<POC>( R, ref border ) ) {
+        if( this.Style.Y<global::A.ParagraphBorders>( R, ref border ) ) {
           this.Border = border;
         }
 
