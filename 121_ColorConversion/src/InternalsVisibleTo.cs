@@ -19,3 +19,5 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("ImageGear.Formats.DICOM")]
 // The Office rendering add-on (part 186).
 [assembly: InternalsVisibleTo("ImageGear.Formats.Office")]
+// The PDF format add-on (parts 065/127).
+[assembly: InternalsVisibleTo("ImageGear.Formats.PDF")]

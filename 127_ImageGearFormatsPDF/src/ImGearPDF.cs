@@ -5,13 +5,15 @@ using System.Threading;
 using ImageGear.Core;
 using ImageGear.Formats;
 using A;
+using App.Metadata;
+using FileStorage;
 
 namespace ImageGear.Formats.PDF
 {
 	/// <summary>
 	/// The ImGearPDF static class.
 	/// </summary>
-	public sealed class ImGearPDF
+	public sealed partial class ImGearPDF
 	{
 		#region Private fields
 
@@ -23,7 +25,7 @@ namespace ImageGear.Formats.PDF
 		/// Only one engine is shared by all threads and it is reference counted; the mutex guards
 		/// creating and releasing it.
 		/// </summary>
-		static EBD pdfInitializationEng = null;					// keeps only the pdfDll Engine reference
+		static PostScriptEngine pdfInitializationEng = null;					// keeps only the pdfDll Engine reference
 		static Mutex initializationMutex = new Mutex ();		// Mutex for thread safety
 
 		/// <summary>
@@ -65,7 +67,7 @@ namespace ImageGear.Formats.PDF
 		{
 			get
 			{
-				return PDFObjectWrapper.CurrentEncoding;
+				return PdfDocument.CurrentEncoding;
 			}
 		}
 
@@ -73,109 +75,109 @@ namespace ImageGear.Formats.PDF
 
 		internal static void ResetEncoding()
 		{
-			A.AAD.SetDefaultEncoding();
+			PdfEngine.SetDefaultEncoding();
 		}
 
 		internal static void ResetLanguage()
 		{
-			A.AAD.SetDefaultLanguage();
+			PdfEngine.SetDefaultLanguage();
 		}
 
 		internal static void ResetCountry()
 		{
-			A.AAD.SetDefaultCountry();
+			PdfEngine.SetDefaultCountry();
 		}
 
         internal static void ResetPSDocInfo()
 		{
-			A.EBD.ResetDefaultInfo();
+			PostScriptEngine.ResetDefaultInfo();
 		}
 
         // Identify the type of stream.  This support is needed when we have multiple streams in the file, but
         //  cannot rely on the content of the extension to tell us reliably.
-        internal static ImGearMetadataFormats GetFileFormat( A.KF f )
+        internal static ImGearMetadataFormats GetFileFormat( EndianStream f )
 		{
 			long			fileOffsetBase;
 			byte[]			buffer = null;
 			ASCIIEncoding	encoding = new ASCIIEncoding();
 			string			testString;
 
-			ImGearMetadataFormats nFileFormat = ImGearMetadataFormats.Invalid;
+			ImGearMetadataFormats nFileFormat = ImGearMetadataFormats.UNKNOWN;
 
 			// ensure the offset returns to where it was when we started.
-			fileOffsetBase = f.Offset;
+			fileOffsetBase = f.Position;
 
 			try
 			{
 				// set the buffer pos to 0
-				f.BufferPos = 0;
+				f.Position = 0;
 
-				if ( f.Has( 4 ) )
+				if ( f.CheckLength( f.Position + 4 ) )
 				{
 					uint	header;
 
 					// check for binary EPS header
-					header = (uint)f.ReadUI32();
+					header = (uint)f.ReadInt32();
 					// Binary EPS header; the read is undone when it does not match.
 					if ( header == 0xc6d3d0c5 )
 					{
-						nFileFormat = ImGearMetadataFormats.PS;
+						nFileFormat = ImGearMetadataFormats.ImGearPS;
 						return nFileFormat;
 					}
 					else
 					{
-						f.Seek( -4, DZ.Current );
+						f.Seek( -4, IGSeekOrigin.CURRENT );
 					}
 				}
 
-				if ( f.Has( 5 ) )
+				if ( f.CheckLength( f.Position + 5 ) )
 				{
 					// check for PDF
-					buffer = f.GetArray( 5 );
+					buffer = f.ReadBytes( 5 );
 					testString = encoding.GetString( buffer );
 					if ( testString == YBD.B(3517) )
 					{
-						nFileFormat = ImGearMetadataFormats.PDF;
+						nFileFormat = ImGearMetadataFormats.ImGearPDF;
 						return nFileFormat;
 					}
 					else
 					{
-						f.Seek( -5, DZ.Current );
+						f.Seek( -5, IGSeekOrigin.CURRENT );
 					}
 				}
 
-				if ( f.Has( 15 ) )
+				if ( f.CheckLength( f.Position + 15 ) )
 				{
 					// check for PDF
-					buffer = f.GetArray( 15 );
+					buffer = f.ReadBytes( 15 );
 					testString = encoding.GetString( buffer );
 					if ( testString == YBD.B(3528) )
 					{
-						nFileFormat = ImGearMetadataFormats.PDF;
+						nFileFormat = ImGearMetadataFormats.ImGearPDF;
 						return nFileFormat;
 					}
 					else
 					{
 #pragma warning disable 0168 // variable declared but not used.
-						long dummy = f.Seek( -15, DZ.Current );
+						long dummy = f.Seek( -15, IGSeekOrigin.CURRENT );
 #pragma warning restore 0168
 					}
 				}
 
-				if ( f.Has( 2 ) )
+				if ( f.CheckLength( f.Position + 2 ) )
 				{
 					// check for PS
-					buffer = f.GetArray( 2 );
+					buffer = f.ReadBytes( 2 );
 					testString = encoding.GetString( buffer );
 					if ( testString == YBD.B(3559) )
 					{
-						nFileFormat = ImGearMetadataFormats.PS;
+						nFileFormat = ImGearMetadataFormats.ImGearPS;
 						return nFileFormat;
 					}
 					else
 					{
 #pragma warning disable 0168 // variable declared but not used.
-						long dummy = f.Seek( -2, DZ.Current );
+						long dummy = f.Seek( -2, IGSeekOrigin.CURRENT );
 #pragma warning restore 0168
 					}
 				}
@@ -185,25 +187,25 @@ namespace ImageGear.Formats.PDF
 				if ( f.Length >= 9 )
 				{
 					// check for PS
-					buffer = f.GetArray( 9 );
+					buffer = f.ReadBytes( 9 );
 					testString = encoding.GetString( buffer );
 					if ( testString == YBD.B(3564) )
 					{
 						if ( !_HasEnd( f ) )
 						{
-							nFileFormat = ImGearMetadataFormats.PS;
+							nFileFormat = ImGearMetadataFormats.ImGearPS;
 							return nFileFormat;
 						}
 					}
 #pragma warning disable 0168 // variable declared but not used.
-					long dummy = f.Seek( -9, DZ.Current );
+					long dummy = f.Seek( -9, IGSeekOrigin.CURRENT );
 #pragma warning restore 0168
 				}
 
 				// search the PDF header in the first bytes of the stream
-				if ( f.Has( 512 ) )
+				if ( f.CheckLength( f.Position + 512 ) )
 				{
-					buffer = f.GetArray( 512 );
+					buffer = f.ReadBytes( 512 );
 					// The loop stops before the last five positions, so a header that starts
 					// exactly there is not found.
 					for ( int i = 0; i < buffer.Length - YBD.B(3517).Length; i++ )
@@ -214,13 +216,13 @@ namespace ImageGear.Formats.PDF
 							buffer[i+3] == YBD.B(3517)[3] &&
 							buffer[i+4] == YBD.B(3517)[4] )
 						{
-							nFileFormat = ImGearMetadataFormats.PDF;
+							nFileFormat = ImGearMetadataFormats.ImGearPDF;
 							return nFileFormat;
 						}
 					}
 
 #pragma warning disable 0168 // variable declared but not used.
-					long dest = f.Seek( -512, DZ.Current );
+					long dest = f.Seek( -512, IGSeekOrigin.CURRENT );
 #pragma warning restore 0168
 				}
 			}
@@ -235,7 +237,7 @@ namespace ImageGear.Formats.PDF
 			finally
 			{
 #pragma warning disable 0168 // variable declared but not used.
-				long dest = f.Seek( fileOffsetBase, DZ.Begin );
+				long dest = f.Seek( fileOffsetBase, IGSeekOrigin.BEGIN );
 #pragma warning restore 0168
 			}
 			
@@ -248,13 +250,13 @@ namespace ImageGear.Formats.PDF
 		/// offset afterwards. It returns true only when both markers are found, in order, and the
 		/// third is absent.
 		/// </summary>
-		internal static bool		_HasEnd( A.KF f )
+		internal static bool		_HasEnd( EndianStream f )
 		{
-			long offset = f.Offset;
-			f.Offset = 0;
+			long offset = f.Position;
+			f.Position = 0;
 			long size = Math.Min( 4096, f.Length );
 			byte[] buffer = new byte[size];
-			f.ReadArray( buffer, 0, (int) size );
+			f.Read( buffer, 0, (int) size );
 
 			ASCIIEncoding encoding = new ASCIIEncoding();
 			string	pageOfStream = encoding.GetString( buffer );
@@ -278,7 +280,7 @@ namespace ImageGear.Formats.PDF
 				}
 			}
 
-			f.Offset = offset;
+			f.Position = offset;
 			return isEPS;
 		}
 
@@ -291,7 +293,7 @@ namespace ImageGear.Formats.PDF
 				// An existing PDF page can only be written as is, without compression.
 				if (inPage is ImGearPDFPage)
 				{
-					if (conversion != ImGearCompressions.None)
+					if (conversion != ImGearCompressions.NONE)
 					{
 						success = false;
 					}
@@ -315,16 +317,16 @@ namespace ImageGear.Formats.PDF
 						case 1:
 							switch(conversion)
 							{
-								case ImGearCompressions.FlateDecode:
-								case ImGearCompressions.JPEG2000:
+								case ImGearCompressions.DEFLATE:
+								case ImGearCompressions.JPEG2K:
 								case ImGearCompressions.LZW:
-								case ImGearCompressions.CCITT3:
-								case ImGearCompressions.CCITT3_2D:
-								case ImGearCompressions.CCITT4:
+								case ImGearCompressions.CCITT_G3:
+								case ImGearCompressions.CCITT_G32D:
+								case ImGearCompressions.CCITT_G4:
 								case ImGearCompressions.RLE:
 									success = true;
 									break;
-								case ImGearCompressions.JBIG2Decode:
+								case ImGearCompressions.JBIG2:
 									if (ImGearFileFormats.Filters.Contains(ImGearFormats.JBIG2))
 										success = true;
 									break;
@@ -340,13 +342,13 @@ namespace ImageGear.Formats.PDF
 						case 7:
 							switch(conversion)
 							{
-								case ImGearCompressions.FlateDecode:
-								case ImGearCompressions.JPEG2000:
+								case ImGearCompressions.DEFLATE:
+								case ImGearCompressions.JPEG2K:
 								case ImGearCompressions.LZW:
 								case ImGearCompressions.RLE:
 									success = true;
 									break;
-								case ImGearCompressions.JBIG2Decode:
+								case ImGearCompressions.JBIG2:
 									if (ImGearFileFormats.Filters.Contains(ImGearFormats.JBIG2))
 										success = true;
 									break;
@@ -355,18 +357,18 @@ namespace ImageGear.Formats.PDF
 							}
 							break;
 						case 8:
-							if (ImGearColorTools.IsGrayPalette(inPage.DIB.Palette))
+							if (global::App.Metadata.PaletteHelper.IsGrayscaleAscending(inPage.DIB.Palette))
 							{
 								switch(conversion)
 								{
-									case ImGearCompressions.FlateDecode:
-									case ImGearCompressions.JPEG2000:
+									case ImGearCompressions.DEFLATE:
+									case ImGearCompressions.JPEG2K:
 									case ImGearCompressions.LZW:
 									case ImGearCompressions.JPEG:
 									case ImGearCompressions.RLE:
 										success = true;
 										break;
-									case ImGearCompressions.JBIG2Decode:
+									case ImGearCompressions.JBIG2:
 										if (ImGearFileFormats.Filters.Contains(ImGearFormats.JBIG2))
 											success = true;
 										break;
@@ -378,13 +380,13 @@ namespace ImageGear.Formats.PDF
 							{
 								switch(conversion)
 								{
-									case ImGearCompressions.FlateDecode:
+									case ImGearCompressions.DEFLATE:
 									case ImGearCompressions.LZW:
-									case ImGearCompressions.JPEG2000:
+									case ImGearCompressions.JPEG2K:
 									case ImGearCompressions.RLE:
 										success = true;
 										break;
-									case ImGearCompressions.JBIG2Decode:
+									case ImGearCompressions.JBIG2:
 										if (ImGearFileFormats.Filters.Contains(ImGearFormats.JBIG2))
 											success = true;
 										break;
@@ -397,13 +399,13 @@ namespace ImageGear.Formats.PDF
 						case 32:
 							switch(conversion)
 							{
-								case ImGearCompressions.FlateDecode:
-								case ImGearCompressions.JPEG2000:
+								case ImGearCompressions.DEFLATE:
+								case ImGearCompressions.JPEG2K:
 								case ImGearCompressions.LZW:
 								case ImGearCompressions.JPEG:
 									success = true;
 									break;
-								case ImGearCompressions.JBIG2Decode:
+								case ImGearCompressions.JBIG2:
 									if (ImGearFileFormats.Filters.Contains(ImGearFormats.JBIG2))
 										success = true;
 									break;
@@ -424,12 +426,12 @@ namespace ImageGear.Formats.PDF
 			return success;
 		}
 		
-		internal static KF			GetPDFImage(KF file, int page, int thumbSize, string resolution, bool isThumb)
+		internal static EndianStream			GetPDFImage(EndianStream file, int page, int thumbSize, string resolution, bool isThumb)
 		{
 			// Needs the engine created in Initialize when the PS filter is present.
 			if(pdfInitializationEng == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.PEngineNotExist, YBD.B(3626));
+				ImGearException.ThrowError(ImGearErrorCodes.CANT_LOAD_LIBRARY, YBD.B(3626));
 			}
 			return pdfInitializationEng.GetPDFImage( file, page, thumbSize, resolution, isThumb );
 		}
@@ -438,24 +440,24 @@ namespace ImageGear.Formats.PDF
 		{
 			if(pdfInitializationEng == null)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.PEngineNotExist, YBD.B(3626));
+				ImGearException.ThrowError(ImGearErrorCodes.CANT_LOAD_LIBRARY, YBD.B(3626));
 			}
 			return pdfInitializationEng.GetPDFImage( filepath, page, thumbSize, resolution, isThumb );
 		}
 
 		/// <summary>
-		/// Returns the AAD class instance for the given thread identifier.
+		/// Returns the PdfEngine class instance for the given thread identifier.
 		/// </summary>
 		/// <param name="id">A managed thread identifier which is got by Thread.ManagedThreadId property.</param>
-		/// <returns>The AAD class instance if the thread is initialized
+		/// <returns>The PdfEngine class instance if the thread is initialized
 		/// by calling of ImGearPDF.Initialize(), else null.</returns>
-		internal static AAD		GetPDFInitialization(int id)
+		internal static PdfEngine		GetPDFInitialization(int id)
 		{
 			// Only the thread's own entry is returned; threads that never called Initialize get
 			// null.
-			foreach ( AAD cf in alInitializedThreads )
+			foreach ( PdfEngine cf in alInitializedThreads )
 			{
-				if ( cf.mThreadId == id )
+				if ( cf.ThreadID == id )
 				{
 					return cf;
 				}
@@ -499,11 +501,11 @@ namespace ImageGear.Formats.PDF
 		public static IImGearFormat CreatePDFFormat(string libraryPath)
 		{
 			// The license is checked before the engine libraries are loaded.
-			ImGearLicense.Activate(ImGearComponents.PDF, 10);
+			ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.PDF, 10);
 
-			if(!ImGearLicense.HasValidLicense())
+			if(!ImGearLicense.IsLicensed())
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.Nolicense, YBD.B(3689));
+				ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, YBD.B(3689));
 			}
 
 			ImGearPDFObject.disp.Load( libraryPath );
@@ -542,11 +544,11 @@ namespace ImageGear.Formats.PDF
 		/// <SeeAlso cref="ImGearFormats.CreatePSFormat()"/>
 		public static IImGearFormat CreatePSFormat(string libraryPath)
 		{
-			ImGearLicense.Activate(ImGearComponents.PDF, 10);
+			ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.PDF, 10);
 
-			if(!ImGearLicense.HasValidLicense())
+			if(!ImGearLicense.IsLicensed())
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.Nolicense, YBD.B(3689));
+				ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, YBD.B(3689));
 			}
 
 			ImGearPDFObject.disp.Load( libraryPath );
@@ -608,17 +610,17 @@ namespace ImageGear.Formats.PDF
 				{
 					// Each thread has one entry with a reference count, so nested Initialize calls
 					// must each be matched by a Terminate.
-					AAD pdfi = GetPDFInitialization(id);
+					PdfEngine pdfi = GetPDFInitialization(id);
 					if ( pdfi == null )
 					{
 						// initialize the thread data only if the format is installed
-						alInitializedThreads.Add( new AAD( id,
+						alInitializedThreads.Add( new PdfEngine( id,
 							sResourcePath + sEncPDFFormat) );
 					}
 					else
 					{
 						// increase thread reference counter
-						pdfi.AddRef();
+						pdfi.InitializePdf();
 					}
 				}
 
@@ -626,20 +628,20 @@ namespace ImageGear.Formats.PDF
 				if ( ImGearFileFormats.Filters.Contains(ImGearFormats.PS) )
 				{
 					// PS needs this thread's PDF entry, so PS alone without the PDF filter throws.
-					AAD pspdfi = GetPDFInitialization(id);
+					PdfEngine pspdfi = GetPDFInitialization(id);
 					if (pspdfi == null)
 					{
-						ImGearException.ThrowError(ImGearErrorCodes.PEngineNotExist,
+						ImGearException.ThrowError(ImGearErrorCodes.CANT_LOAD_LIBRARY,
 							YBD.B(3730));
 					}
 
 					// Check if dll still exist
-					if (! EBD.CheckPDFEXKitExists(sResourcePath + sPExtKitFormat) )
+					if (! PostScriptEngine.CheckPDFEXKitExists(sResourcePath + sPExtKitFormat) )
 					{
 						// warning if dll is unavailable
 						if ( ImGearWarning.AddWarning != null )
 						{
-							ImGearWarning.AddWarningObject(ImGearErrorCodes.PEngineNotExist, YBD.B(3626));
+							ImGearWarning.Warning(ImGearErrorCodes.CANT_LOAD_LIBRARY, YBD.B(3626));
 						}
 					}
 					else
@@ -651,13 +653,13 @@ namespace ImageGear.Formats.PDF
 						{
 							if ( pdfInitializationEng == null )
 							{
-								pdfInitializationEng = new EBD(
+								pdfInitializationEng = new PostScriptEngine(
 								 sResourcePath + sPExtKitFormat );
 							}
 							else
 							{
 								// increase thread reference counter
-								pdfInitializationEng.AddRef();
+								pdfInitializationEng.Initialize();
 							}
 						}
 						finally
@@ -691,8 +693,8 @@ namespace ImageGear.Formats.PDF
 					// Initialize took none, so calls must stay balanced.
 					if ( pdfInitializationEng != null )
 					{
-						pdfInitializationEng.DecrRef();
-						if ( pdfInitializationEng.mRefCount == 0 )
+						pdfInitializationEng.Terminate();
+						if ( pdfInitializationEng.RefCount == 0 )
 						{
 							pdfInitializationEng.Dispose();
 							pdfInitializationEng = null;
@@ -705,12 +707,12 @@ namespace ImageGear.Formats.PDF
 				}
 
 				// release the thread's PDF resources
-				AAD pdfi = GetPDFInitialization(id);
+				PdfEngine pdfi = GetPDFInitialization(id);
 				// The thread entry is disposed and removed only when its count reaches zero.
 				if ( pdfi != null )
 				{
-					pdfi.DecrRef();
-					if ( pdfi.mRefCount == 0 )
+					pdfi.TerminatePdf();
+					if ( pdfi.RefCount == 0 )
 					{
 						pdfi.Dispose();
 						alInitializedThreads.Remove( pdfi );
@@ -727,7 +729,7 @@ namespace ImageGear.Formats.PDF
 		/// </returns>
 		public static ImGearPDEGraphicState GetDefaultGraphicState()
 		{
-			return SBD.ET();
+			return GraphicStateDefaults.GetDefaultGraphicState();
 		}
 
 		#endregion

@@ -1,4 +1,5 @@
 using System;
+using FileStorage;
 using System.Collections;
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -102,13 +103,13 @@ namespace ImageGear.Formats.PDF
 			int index = -1;
 			if (page != null)
 			{
-				ImGearPDFDocument doc = (ImGearPDFDocument)this.Document;
+				ImGearPDFDocument doc = (ImGearPDFDocument)this.Owner;
 				// Brings the document up to date before the engine's page list is changed.
 				doc.UpdateDocument();
-				PDFObjectWrapper	pdfWrapper = doc.DocumentObjectWrapper;
+				PdfDocument	pdfWrapper = doc.PDFDoc;
 				if (page is ImGearPDFPage)
 				{
-					ILPSPage		pdfPage = ((ImGearPDFPage)page).LPSPage;
+					PdfPage		pdfPage = ((ImGearPDFPage)page).PDFPage;
 					// -2 is the position the engine is given for appending; only the engine page
 					// behind the wrapper is inserted.
 					pdfWrapper.InsertPage(-2, pdfPage);
@@ -117,7 +118,7 @@ namespace ImageGear.Formats.PDF
 				{
 					// Vector pages cannot be inserted; the error is raised before either list
 					// changes.
-					ImGearException.ThrowError(ImGearErrorCodes.UnsupportedType);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE);
 				}
 				else
 				{
@@ -131,7 +132,7 @@ namespace ImageGear.Formats.PDF
 				index = base.Add(page);
 				// The document keeps its own page count, which must follow every insert and
 				// remove.
-				doc.Pages_Cnt++;
+				doc.ActualCount++;
 			}
 
 			return (index);
@@ -175,7 +176,7 @@ namespace ImageGear.Formats.PDF
 		{
 			// Each page is removed through RemoveAt, so every page is disposed and taken out of
 			// the engine one at a time.
-			ImGearPDFDocument doc = (ImGearPDFDocument)this.Document;
+			ImGearPDFDocument doc = (ImGearPDFDocument)this.Owner;
 			doc.UpdateDocument();
 			// The count is taken once, because each RemoveAt(0) shortens the list; with an empty
 			// document the loop does not run.
@@ -307,19 +308,19 @@ namespace ImageGear.Formats.PDF
 
 			if (page != null)
 			{
-				ImGearPDFDocument doc = (ImGearPDFDocument)this.Document;
+				ImGearPDFDocument doc = (ImGearPDFDocument)this.Owner;
 				doc.UpdateDocument();
-				PDFObjectWrapper pdfWrapper = doc.DocumentObjectWrapper;
+				PdfDocument pdfWrapper = doc.PDFDoc;
 				if (page is ImGearPDFPage)
 				{
-					ILPSPage		pdfPage = ((ImGearPDFPage)page).LPSPage;
+					PdfPage		pdfPage = ((ImGearPDFPage)page).PDFPage;
 					// The index is passed to the engine unchanged, so it must be valid for both
 					// the engine and the managed list.
 					pdfWrapper.InsertPage(index, pdfPage);
 				}
 				else if (page is ImGearVectorPage)
 				{
-					ImGearException.ThrowError(ImGearErrorCodes.UnsupportedType);
+					ImGearException.ThrowError(ImGearErrorCodes.INVALID_TYPE);
 				}
 				else
 				{
@@ -329,7 +330,7 @@ namespace ImageGear.Formats.PDF
 				// A null page is ignored; nothing is inserted and the count is unchanged.
 				base.Insert(index, page);
 
-				doc.Pages_Cnt++;
+				doc.ActualCount++;
 			}
 		}
 
@@ -380,9 +381,9 @@ namespace ImageGear.Formats.PDF
 			// Checks the index before any state changes, so a bad index leaves the engine and the
 			// list intact.
 			if (index < 0 || index >= this.Count)
-				ImGearException.ThrowError(ImGearErrorCodes.InvalidArrayIndex);
+				ImGearException.ThrowError(ImGearErrorCodes.INDEX_OUT_OF_RANGE);
 
-			ImGearPDFDocument doc = (ImGearPDFDocument)this.Document;
+			ImGearPDFDocument doc = (ImGearPDFDocument)this.Owner;
 			doc.UpdateDocument();
 
 			// Reads the raw slot; a page that was never loaded is null and needs no disposal.
@@ -392,10 +393,10 @@ namespace ImageGear.Formats.PDF
 
 			// Removes from the engine first and then from the managed list, keeping the same index
 			// in both.
-			doc.DocumentObjectWrapper.RemovePage(index, 1);
+			doc.PDFDoc.DeletePages(index, 1);
 			base.RemoveAt(index);
 
-			doc.Pages_Cnt--;
+			doc.ActualCount--;
 		}
 
 		/// <summary>
@@ -501,11 +502,11 @@ namespace ImageGear.Formats.PDF
 				// loaded yet.
 				if (base[index] == null)
 				{
-					ImGearPDFDocument doc = (ImGearPDFDocument)this.Document;
-					PDFObjectWrapper pdfWrapper = doc.DocumentObjectWrapper;
+					ImGearPDFDocument doc = (ImGearPDFDocument)this.Owner;
+					PdfDocument pdfWrapper = doc.PDFDoc;
 					// The engine page number is offset by the document's FirstPage, e.g. FirstPage
 					// 1 and index 0 loads engine page 1.
-					base[index] = new ImGearPDFPage(pdfWrapper.GetPage(doc.FirstPage + index), this.Document.Metadata.Format);
+					base[index] = new ImGearPDFPage(pdfWrapper.GetPage(doc.ActualStart + index), this.Owner.Metadata.Format);
 				}
 				return base[index];
 			}
@@ -540,7 +541,7 @@ namespace ImageGear.Formats.PDF
 
 		internal ImGearPDFDocumentPageArray() 
 		{
-			mArray = new ArrayList();
+			Items = new ArrayList();
 		}
 
 		/// <summary>
@@ -548,7 +549,7 @@ namespace ImageGear.Formats.PDF
 		/// </summary>
 		private ImGearPDFDocumentPageArray(ArrayList array)
 		{
-			this.mArray = array;
+			this.Items = array;
 		}
 
 		private bool	isDisposed = false;

@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 
 using ImageGear.Core;
 using ImageGear.Formats.PDF;
@@ -104,7 +105,7 @@ internal class CasFile : ImGearPDFObject
 	/// </summary>
 	/// <param name="readSize">Number of bytes to read.</param>
 	/// <param name="pStream">The destination data stream.</param>
-	public void ReadToStream(int readSize, b.DataStream pStream)
+	public void ReadToStream(int readSize, EndianStream pStream)
 		{
 		// Set the buffer size to read blocks of data from 
 		// a file and write them into a data stream.
@@ -139,7 +140,7 @@ internal class CasFile : ImGearPDFObject
 			}
 
 		// Set the stream position to the beginning of the stream.
-		pStream.Seek(0, IGSeekOrigin.SeekSet);
+		pStream.Seek(0, IGSeekOrigin.BEGIN);
 		}
 
 	/// <summary>
@@ -147,7 +148,7 @@ internal class CasFile : ImGearPDFObject
 	/// </summary>
 	/// <param name="pStream">The data stream to write.</param>
 	/// <returns>The number of bytes written to the file.</returns>
-	public int WriteFromStream(b.DataStream pStream)
+	public int WriteFromStream(EndianStream pStream)
 		{
 		long orgPos = 0;
 		int writeSize = 0;
@@ -155,7 +156,7 @@ internal class CasFile : ImGearPDFObject
 		try
 			{
 			orgPos = pStream.Position;
-			pStream.Seek(0, IGSeekOrigin.SeekEnd);
+			pStream.Seek(0, IGSeekOrigin.END);
 			// Only the data from the current position to the end is written; with position 2 in a
 			// 10 byte stream, 8 bytes are written.
 			totalSize = (int)(pStream.Position - orgPos);
@@ -172,7 +173,7 @@ internal class CasFile : ImGearPDFObject
 					}
 				// Seeks again each pass because the stream position is not relied on between
 				// chunks; the offset is the running count of bytes written.
-				pStream.Seek(orgPos + writeSize, IGSeekOrigin.SeekSet);
+				pStream.Seek(orgPos + writeSize, IGSeekOrigin.BEGIN);
 				// The bytes Read returns are not checked, so the full chunk size is always
 				// written.
 				pStream.Read(dataBuffer, 
@@ -198,7 +199,7 @@ internal class CasFile : ImGearPDFObject
 		finally
 			{
 			// Position back
-			pStream.Seek(orgPos, IGSeekOrigin.SeekSet);
+			pStream.Seek(orgPos, IGSeekOrigin.BEGIN);
 			}
 		return writeSize;
 		}

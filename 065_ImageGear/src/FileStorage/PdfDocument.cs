@@ -6,15 +6,15 @@ using ImageGear.Formats.PDF;
 using ImageGear.Formats.JPG;
 using System.Runtime.InteropServices;
 using System.Text;
-using b;
-using c;
+using App.Metadata;
+using Codecs;
 using System.Collections;
 namespace FileStorage
 {
 	/// <summary>
 	/// Represents a PDF document, created by the PDFLib API.
 	/// </summary>
-	internal class PdfDocument : ImGearPDFObject
+	internal partial class PdfDocument : ImGearPDFObject
 	{
 		#region Fields
 		/// <summary>
@@ -277,17 +277,17 @@ namespace FileStorage
 			PdfDocument result;
 			using (FileStream fs = new FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.Read))
 			{
-				format = ImGearPDF.DetectFormat(DataStream.Create(fs));
+				format = ImGearPDF.GetFileFormat(EndianStream.WrapStream(fs));
 				switch (format)
 				{
-					case ImGearMetadataFormats.PDF:
+					case ImGearMetadataFormats.ImGearPDF:
 						// The password and PostScript conversion settings come from the global
 						// filter parameters, so every file opened this way uses the same values.
 						string password = (string)ImGearFileFormats.Filters.Get(ImGearFormats.PDF).Parameters.GetByName("Password").Value;
 						result = OpenFileWithPassword(fs, password);
 						break;
 
-					case ImGearMetadataFormats.PS:
+					case ImGearMetadataFormats.ImGearPS:
 						int width = (int)ImGearFileFormats.Filters.Get(ImGearFormats.PS).Parameters.GetByName("Width").Value;
 						int height = (int)ImGearFileFormats.Filters.Get(ImGearFormats.PS).Parameters.GetByName("Height").Value;
 						string jobOptionsFile = (string)ImGearFileFormats.Filters.Get(ImGearFormats.PS).Parameters.GetByName("JobOptionsFile").Value;
@@ -336,7 +336,7 @@ namespace FileStorage
 			return true;
 		}
 
-		public static PdfDocument OpenStreamWithPassword(DataStream stream, string Password)
+		public static PdfDocument OpenStreamWithPassword(EndianStream stream, string Password)
 		{
 			PdfDocument result = null;
 			// A readable file is opened by path first. If that fails for any reason, the code
@@ -361,22 +361,22 @@ namespace FileStorage
 			try
 			{
 				position = stream.Position;
-				stream.Seek(0, IGSeekOrigin.End);
+				stream.Seek(0, IGSeekOrigin.END);
 				int length = (int)(stream.Position - position);
 				// An empty remainder leaves result null. No document is created and no error is
 				// raised.
 				if (length > 0)
 				{
-					stream.Seek(position, IGSeekOrigin.Begin);
+					stream.Seek(position, IGSeekOrigin.BEGIN);
 					byte[] data = new byte[length];
-					stream.Read(data, (int)position, length);
+					stream.Read(data, 0, length);
 					result = new PdfDocument(ImGearFormats.PDF, data, Password);
 				}
 			}
 			finally
 			{
 				// The caller's stream position is restored even when the native open throws.
-				stream.Seek(position, IGSeekOrigin.Begin);
+				stream.Seek(position, IGSeekOrigin.BEGIN);
 			}
 			return result;
 		}
@@ -389,7 +389,7 @@ namespace FileStorage
 			return new PdfDocument(ImGearFormats.PS, convertedFile, "");
 		}
 
-		public static PdfDocument ConvertPostScriptStream(DataStream stream, int width, int height, string jobOptionsFile, bool autoPosition)
+		public static PdfDocument ConvertPostScriptStream(EndianStream stream, int width, int height, string jobOptionsFile, bool autoPosition)
 		{
 			PdfDocument result = null;
 			// Same order as OpenStreamWithPassword: convert by path when the file can be reopened,
@@ -410,16 +410,16 @@ namespace FileStorage
 
 			// The converted stream is read from its current position to its end. Its position is
 			// restored afterwards.
-			DataStream converted = ImGearPDF.ConvertPostScript(stream, width, height, jobOptionsFile, autoPosition);
+			EndianStream converted = ImGearPDF.ConvertPostScript(stream, width, height, jobOptionsFile, autoPosition);
 			long position = 0;
 			try
 			{
 				position = converted.Position;
-				converted.Seek(0, IGSeekOrigin.End);
+				converted.Seek(0, IGSeekOrigin.END);
 				int length = (int)(converted.Position - position);
 				if (length > 0)
 				{
-					converted.Seek(position, IGSeekOrigin.Begin);
+					converted.Seek(position, IGSeekOrigin.BEGIN);
 					byte[] data = new byte[length];
 					converted.Read(data, (int)position, length);
 					result = new PdfDocument(ImGearFormats.PS, data, "");
@@ -427,7 +427,7 @@ namespace FileStorage
 			}
 			finally
 			{
-				converted.Seek(position, IGSeekOrigin.Begin);
+				converted.Seek(position, IGSeekOrigin.BEGIN);
 			}
 			return result;
 		}
@@ -706,7 +706,7 @@ namespace FileStorage
 			{
 				switch (DecimationType)
 				{
-					case ImGearDecimationTypes.GH_1_GV_1:
+					case ImGearDecimationTypes.Decim_1x1_1x1_1x1:
 						HSamples.PutInt(0, false, 1);
 						HSamples.PutInt(1, false, 1);
 						HSamples.PutInt(2, false, 1);
@@ -716,7 +716,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_2_GV_1:
+					case ImGearDecimationTypes.Decim_2x1_1x1_1x1:
 						HSamples.PutInt(0, false, 2);
 						HSamples.PutInt(1, false, 1);
 						HSamples.PutInt(2, false, 1);
@@ -726,7 +726,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_1_GV_2:
+					case ImGearDecimationTypes.Decim_1x2_1x1_1x1:
 						HSamples.PutInt(0, false, 1);
 						HSamples.PutInt(1, false, 1);
 						HSamples.PutInt(2, false, 1);
@@ -736,7 +736,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_2_GV_2:
+					case ImGearDecimationTypes.Decim_2x2_1x1_1x1:
 						HSamples.PutInt(0, false, 2);
 						HSamples.PutInt(1, false, 1);
 						HSamples.PutInt(2, false, 1);
@@ -746,7 +746,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_4_GV_1:
+					case ImGearDecimationTypes.Decim_4x1_1x1_1x1:
 						HSamples.PutInt(0, false, 4);
 						HSamples.PutInt(1, false, 1);
 						HSamples.PutInt(2, false, 1);
@@ -756,7 +756,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_1_GV_4:
+					case ImGearDecimationTypes.Decim_1x4_1x1_1x1:
 						HSamples.PutInt(0, false, 1);
 						HSamples.PutInt(1, false, 1);
 						HSamples.PutInt(2, false, 1);
@@ -766,7 +766,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_4_GV_2:
+					case ImGearDecimationTypes.Decim_4x2_1x1_1x1:
 						HSamples.PutInt(0, false, 4);
 						HSamples.PutInt(1, false, 1);
 						HSamples.PutInt(2, false, 1);
@@ -776,7 +776,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_2_GV_4:
+					case ImGearDecimationTypes.Decim_2x4_1x1_1x1:
 						HSamples.PutInt(0, false, 2);
 						HSamples.PutInt(1, false, 1);
 						HSamples.PutInt(2, false, 1);
@@ -786,7 +786,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_4_GV_4:
+					case ImGearDecimationTypes.Decim_2x2_2x1_2x1:
 						HSamples.PutInt(0, false, 2);
 						HSamples.PutInt(1, false, 2);
 						HSamples.PutInt(2, false, 2);
@@ -796,7 +796,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_1_1_1_GV_1_2_2:
+					case ImGearDecimationTypes.Decim_4x1_2x1_2x1:
 						HSamples.PutInt(0, false, 4);
 						HSamples.PutInt(1, false, 2);
 						HSamples.PutInt(2, false, 2);
@@ -806,7 +806,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 1);
 						break;
 
-					case ImGearDecimationTypes.GH_1_GV_1_2_2:
+					case ImGearDecimationTypes.Decim_1x4_1x2_1x2:
 						HSamples.PutInt(0, false, 1);
 						HSamples.PutInt(1, false, 1);
 						HSamples.PutInt(2, false, 1);
@@ -816,7 +816,7 @@ namespace FileStorage
 						VSamples.PutInt(2, false, 2);
 						break;
 
-					case ImGearDecimationTypes.GH_1_2_2_GV_1_2_2:
+					case ImGearDecimationTypes.Decim_4x4_2x2_2x2:
 						HSamples.PutInt(0, false, 4);
 						HSamples.PutInt(1, false, 2);
 						HSamples.PutInt(2, false, 2);
@@ -848,21 +848,21 @@ namespace FileStorage
 
 			switch (codecPDF)
 			{
-				case ImGearCompressions.CCITT_FAX_G31D:
+				case ImGearCompressions.CCITT_G3:
 					filter.Name = new ImGearPDFAtom("CCITTFaxDecode");
 					dict = new ImGearPDFBasDict(this, false, 2);
 					dict.PutInt(new ImGearPDFAtom("K"), false, 0); //(int)IGCCITT::CCITT_GROUP_31D
 					dict.PutInt(new ImGearPDFAtom("Columns"), false, dib.Width);
 					break;
 
-				case ImGearCompressions.CCITT_FAX_G4:
+				case ImGearCompressions.CCITT_G4:
 					filter.Name = new ImGearPDFAtom("CCITTFaxDecode");
 					dict = new ImGearPDFBasDict(this, false, 2);
 					dict.PutInt(new ImGearPDFAtom("K"), false, 4); //(int)IGCCITT::CCITT_GROUP_4
 					dict.PutInt(new ImGearPDFAtom("Columns"), false, dib.Width);
 					break;
 
-				case ImGearCompressions.CCITT_FAX_G32D:
+				case ImGearCompressions.CCITT_G32D:
 					filter.Name = new ImGearPDFAtom("CCITTFaxDecode");
 					dict = new ImGearPDFBasDict(this, false, 2);
 					dict.PutInt(new ImGearPDFAtom("K"), false, -1); //(int)IGCCITT::CCITT_GROUP_32D
@@ -892,12 +892,12 @@ namespace FileStorage
 					dict.Put(new ImGearPDFAtom("VSamples"), VSamples);
 					break;
 
-				case ImGearCompressions.PACK_BITS:
+				case ImGearCompressions.PACKED_BITS:
 					// PackBits data is labelled with the FlateDecode filter name.
 					filter.Name = new ImGearPDFAtom("FlateDecode");
 					break;
 
-				case ImGearCompressions.JPEG2:
+				case ImGearCompressions.JPEG2K:
 					filter.Name = new ImGearPDFAtom("JPXDecode");
 					dict = new ImGearPDFBasDict(this, false, 2);
 					dict.PutInt(new ImGearPDFAtom("Width"), false, dib.Width);   //required
@@ -908,7 +908,7 @@ namespace FileStorage
 					filter.Name = new ImGearPDFAtom("LZWDecode");
 					break;
 
-				case ImGearCompressions.RLE8:
+				case ImGearCompressions.RLE:
 					filter.Name = new ImGearPDFAtom("RunLengthDecode");
 					break;
 			}
@@ -939,7 +939,7 @@ namespace FileStorage
 			filter.EncodeParams = null;
 		}
 
-		private EncodedImage GetImageCodecsMapForConversion(ImGearPage image, bool bIsMask, ImGearColorSpaceIDs force_cs)
+		private ConversionResult GetImageCodecsMapForConversion(ImGearPage image, bool bIsMask, ImGearColorSpaceIDs force_cs)
 		{
 			/* map color spaces to corresponding codecs, & bits/pixel */
 			ArrayList Codecs = new ArrayList();
@@ -948,30 +948,30 @@ namespace FileStorage
 			// offered only at the depths listed below.
 			for (int nBits = 1; nBits <= 8; ++nBits)
 			{
-				Codecs.Add(new ImageFormatOption(ImGearColorSpaceIDs.BILEVEL, nBits, 0, null));
+				Codecs.Add(new PixelFormat(ImGearColorSpaceIDs.I, nBits, 0, null));
 			}
 
-			Codecs.Add(new ImageFormatOption(ImGearColorSpaceIDs.GRAY, 8, 0, null));
-			Codecs.Add(new ImageFormatOption(ImGearColorSpaceIDs.INDEXED, 8, 0, null));
-			Codecs.Add(new ImageFormatOption(ImGearColorSpaceIDs.RGB, 8, 0, null));
-			Codecs.Add(new ImageFormatOption(ImGearColorSpaceIDs.RGB, 16, 0, null));
+			Codecs.Add(new PixelFormat(ImGearColorSpaceIDs.Grayscale, 8, 0, null));
+			Codecs.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 8, 0, null));
+			Codecs.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, null));
+			Codecs.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 16, 0, null));
 
 			ImGearSaveOptions saveOptions = ImGearSaveOptions.Default;
 			saveOptions.ForceColorspace = force_cs;
 
-			EncodedImage dictImageCodecs = ImageEncoder.Acquire(image, Codecs, saveOptions, bIsMask, true);
+			ConversionResult dictImageCodecs = RasterConversion.PrepareForSaveWithBlending(image, Codecs, saveOptions, bIsMask, true);
 
 			return dictImageCodecs;
 		}
 
 
-		EncodedImage GetImageCodecsMapForRendering(ImGearPage image, bool bIsMask)
+		ConversionResult GetImageCodecsMapForRendering(ImGearPage image, bool bIsMask)
 		{
 			// Rendering accepts only 8-bit RGB, so the encoder must convert every image to that
 			// form.
 			ArrayList Codecs = new ArrayList();
-			Codecs.Add(new ImageFormatOption(ImGearColorSpaceIDs.RGB, 8, 0, null));
-			return ImageEncoder.Acquire(image, Codecs, ImGearSaveOptions.Default, bIsMask);
+			Codecs.Add(new PixelFormat(ImGearColorSpaceIDs.RGB, 8, 0, null));
+			return RasterConversion.PrepareForSave(image, Codecs, ImGearSaveOptions.Default, bIsMask);
 		}
 
 		public ImGearPDFBookmark GetBookmarkRoot()
@@ -1217,7 +1217,7 @@ namespace FileStorage
 			// Page indexes here are zero-based, from 0 to PageCount - 1.
 			if (index < 0 || index >= this.PageCount)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.INVALID_ARGUMENT);
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
 			}
 
 			PdfPage result = PdfPage.Open(this, index);
@@ -1310,15 +1310,15 @@ namespace FileStorage
 			// Only RLE8 and PackBits are kept as they are. Every other codec maps to PackBits.
 			switch (codec)
 			{
-				case ImGearCompressions.RLE8:
-				case ImGearCompressions.PACK_BITS:
+				case ImGearCompressions.RLE:
+				case ImGearCompressions.PACKED_BITS:
 					return codec;
 				case ImGearCompressions.JPEG:
-				case ImGearCompressions.JPEG2:
-				case ImGearCompressions.UNCOMPRESSED:
-					return ImGearCompressions.PACK_BITS;
+				case ImGearCompressions.JPEG2K:
+				case ImGearCompressions.NONE:
+					return ImGearCompressions.PACKED_BITS;
 				default:
-					return ImGearCompressions.PACK_BITS;
+					return ImGearCompressions.PACKED_BITS;
 			}
 		}
 
@@ -1381,7 +1381,7 @@ namespace FileStorage
 		{
 			try
 			{
-				CPDDoc_ReplacePages(m_hPDObject, index, doc.m_hPDObject, pagenum, count, ImGearPDF.BoolToShort(FirstPageInNewDoc));
+				CPDDoc_ReplacePages(m_hPDObject, index, doc.m_hPDObject, pagenum, count, ImGearPDF.BoolToUShort(FirstPageInNewDoc));
 			}
 			catch (System.Exception ex)
 			{
@@ -1461,7 +1461,7 @@ namespace FileStorage
 				bWasAuthenticated = requestedPerms == currentPerms;
 			}
 
-			return ImGearPDF.BoolToShort(bWasAuthenticated);
+			return ImGearPDF.BoolToUShort(bWasAuthenticated);
 		}
 
 
@@ -1499,7 +1499,7 @@ namespace FileStorage
 			return (result);
 		}
 
-		public void SaveDocument(ImGearPDFSaveFlags SaveFlags, int first_page, int last_page, DataStream pStream)
+		public void SaveDocument(ImGearPDFSaveFlags SaveFlags, int first_page, int last_page, EndianStream pStream)
 		{
 			CasFile casFile;
 			CasPathName pathName;
@@ -1575,7 +1575,7 @@ namespace FileStorage
 		/// <param name="PSLevel">one of the PostScript levels included in ImGear</param>
 		/// <param name="Encoding">text encoding of the output</param>
 		/// <param name="destination"></param>
-		public void PrintToStream(ImGearPSType OutputType, ImGearPSLevel PSLevel, ImGearPDFTextEncoding Encoding, DataStream destination)
+		public void PrintToStream(ImGearPSType OutputType, ImGearPSLevel PSLevel, ImGearPDFTextEncoding Encoding, EndianStream destination)
 		{
 			ImGearPDFPrintOptions PrintParams = new ImGearPDFPrintOptions();
 			ImGearPDFStream.ImGearPDFStreamWriter StreamWriter = new ImGearPDFStream.ImGearPDFStreamWriter(PrintWriter);
@@ -1680,7 +1680,7 @@ namespace FileStorage
 			// runs.
 			using (FileStream fs = new FileStream(sourceFileName, FileMode.Create, FileAccess.Write, FileShare.None))
 			{
-				PrintToStream(OutputType, PSLevel, Encoding, DataStream.Create(fs));
+				PrintToStream(OutputType, PSLevel, Encoding, EndianStream.WrapStream(fs));
 			}
 		}
 
@@ -1690,22 +1690,22 @@ namespace FileStorage
 		/// </summary>
 		private class PdfWriteBuffer
 		{
-			DataStream internalMemStream;
-			DataStream destinationStream;
+			EndianStream internalMemStream;
+			EndianStream destinationStream;
 			long memLen = 32768;
 
 			public PdfWriteBuffer()
 			{
-				this.internalMemStream = DataStream.Create();
+				this.internalMemStream = EndianStream.CreateTempStream();
 			}
 
 			public PdfWriteBuffer(long memLen)
 			{
 				this.memLen = memLen;
-				this.internalMemStream = DataStream.Create();
+				this.internalMemStream = EndianStream.CreateTempStream();
 			}
 
-			public void SetTarget(DataStream stream)
+			public void SetTarget(EndianStream stream)
 			{
 				this.destinationStream = stream;
 				// Flushes the destination before any print output is written to it.
@@ -1714,21 +1714,21 @@ namespace FileStorage
 
 			public void Append(byte[] buffer)
 			{
-				this.internalMemStream.Write(buffer);
+				this.internalMemStream.WriteBytes(buffer);
 				// The check runs after each write, so one large chunk can push a single copy past
 				// memLen. For example, 30000 bytes followed by a 5000-byte chunk copies 35000
 				// bytes at once.
 				if (internalMemStream.Length >= this.memLen)
 				{
-					this.internalMemStream.writeTo(this.destinationStream);
-					this.internalMemStream.Clear();
+					this.internalMemStream.CopyTo(this.destinationStream);
+					this.internalMemStream.Length = 0;
 				}
 			}
 
 			public void FlushBuffer()
 			{
-				this.internalMemStream.writeTo(this.destinationStream);
-				this.internalMemStream.Clear();
+				this.internalMemStream.CopyTo(this.destinationStream);
+				this.internalMemStream.Length = 0;
 			}
 		}
 		#endregion

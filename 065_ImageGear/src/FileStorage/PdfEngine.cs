@@ -3,7 +3,7 @@ using System.Runtime.InteropServices;
 
 namespace FileStorage
 {
-    internal class PdfEngine : ImageGear.Formats.PDF.ImGearPDFObject
+    internal partial class PdfEngine : ImageGear.Formats.PDF.ImGearPDFObject
     {
         /// <summary>
         /// These subfolder names are appended to the resource path for the font, CMap, CIDFont and

@@ -1,7 +1,7 @@
 namespace FileStorage
 {
-	using b;
-	using c;
+	using App.Metadata;
+	using Codecs;
 	using global::ImageGear.Core;
 	using global::ImageGear.Formats;
 	using global::ImageGear.Formats.PDF;
@@ -11,7 +11,7 @@ namespace FileStorage
 	/// Handler for the PDF file format. Each read or write opens its own native document and
 	/// releases it before returning, except where a returned wrapper still owns it.
 	/// </summary>
-	internal class PdfFormat : FileFormatBase
+	internal partial class PdfFormat : ImageFormatBase
 	{
 		public static IImGearFormat Create()
 		{
@@ -27,13 +27,13 @@ namespace FileStorage
 			RegisterFilter();
 		}
 
-		public override bool CanBeDetected(DataStream IOStream)
+		public override bool CanBeDetected(EndianStream IOStream)
 		{
 			bool Res = false;
 
 			// Detection depends only on the metadata format reported for the stream; PDFX is not
 			// accepted here.
-			if (ImGearPDF.GetMetadataFormat(IOStream) == ImGearMetadataFormats.PDF)
+			if (ImGearPDF.GetFileFormat(IOStream) == ImGearMetadataFormats.ImGearPDF)
 			{
 				Res = true;
 			}
@@ -41,7 +41,7 @@ namespace FileStorage
 			return Res;
 		}
 
-		public override int GetPageCount(DataStream IOStream, FormatOptions FrmtOptions)
+		public override int GetPageCount(EndianStream IOStream, FormatOptions FrmtOptions)
 		{
 			PdfFormatOptions arg = (PdfFormatOptions)FrmtOptions;
 
@@ -56,13 +56,13 @@ namespace FileStorage
 			return Result;
 		}
 
-		public override ImGearRasterPage ReadThumbnail(DataStream IOStream, int PageNum
+		public override ImGearRasterPage ReadThumbnail(EndianStream IOStream, int PageNum
 			, IGFormatCommands options, FormatOptions FrmtOptions)
 		{
          return null;
 		}
 
-		public override ImGearPage ReadPage(DataStream IOStream, int PageNum, IGFormatCommands Options,
+		public override ImGearPage ReadPage(EndianStream IOStream, int PageNum, IGFormatCommands Options,
          FormatOptions FrmtOptions)
 		{
 			PdfFormatOptions arg = (PdfFormatOptions)FrmtOptions;
@@ -74,20 +74,20 @@ namespace FileStorage
 			// aLoaded is disposed right after the page wrapper is built, so the page must not
 			// depend on the document staying open.
 			aResult = new ImGearPDFPage(aLoaded.GetPage(PageNum),
-				ImGearMetadataFormats.PDF);
+				ImGearMetadataFormats.ImGearPDF);
 			aLoaded.Dispose();
 
 			return aResult;
 		}
 
-		public override void WriteStdPage(ImGearPage Page, DataStream IOStream, int PageNum,
+		public override void WriteStdPage(ImGearPage Page, EndianStream IOStream, int PageNum,
 			ImGearCompressions Compression, ImGearSavingModes SaveMode,
          ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
 		{
-			// NONE is mapped to UNKNOWN before it is passed to AppendImage.
+			// NONE is mapped to AUTO before it is passed to AppendImage.
 			if (Compression == ImGearCompressions.NONE)
 			{
-				Compression = ImGearCompressions.UNKNOWN;
+				Compression = ImGearCompressions.AUTO;
 			}
 
 			PdfFormatOptions _fOptions = (PdfFormatOptions)FrmtOptions;
@@ -102,12 +102,12 @@ namespace FileStorage
 			// that is neither PDF nor PDFX also ends up as a new document.
 			if (SaveMode != ImGearSavingModes.OVERWRITE)
 			{
-				switch (ImGearPDF.GetMetadataFormat(IOStream))
+				switch (ImGearPDF.GetFileFormat(IOStream))
 				{
 					case ImGearMetadataFormats.PDFX:
 						real_document = PdfDocument.OpenStreamWithPassword(IOStream, Password);
 						break;
-					case ImGearMetadataFormats.PDF:
+					case ImGearMetadataFormats.ImGearPDF:
                   // The target is opened with TargetPassword and the related options, not with the
                   // source Password.
                   real_document = PdfDocument.GetRealPDFDocument(IOStream, _fOptions.TargetPassword, _fOptions.TargetGetDefaultPwd, _fOptions.CachingType, _fOptions.EnableLayers);
@@ -136,14 +136,14 @@ namespace FileStorage
 			}
 			else if (Page is ImGearVectorPage)
 			{
-				ImGearException.ThrowError(ImGearErrorCodes.UNKNOWN_IMAGE_FORMAT);
+				ImGearException.ThrowError(ImGearErrorCodes.CANT_SAVE_FORMAT);
 			}
 			else if (null != Page)
 			{
 				// A raster page is first written into a temporary one-page document, so the page
 				// to copy is at index 0.
 				page_document = PdfDocument.Create();
-				ImGearColorSpaceIDs forceColorspace = ImGearColorSpaceIDs.AUTO_DETECT;
+				ImGearColorSpaceIDs forceColorspace = ImGearColorSpaceIDs.NONE;
 				if (null != SaveOptions)
 				{
 					forceColorspace = SaveOptions.ForceColorspace;
@@ -192,7 +192,7 @@ namespace FileStorage
 			real_document.Dispose();
 		}
 
-		public override ImGearDocument ReadDocument(DataStream IOStream, int StartPageNumber,
+		public override ImGearDocument ReadDocument(EndianStream IOStream, int StartPageNumber,
 			int PageCount, IGFormatCommands Options, FormatOptions FrmtOptions)
 		{
 			PdfFormatOptions _fOptions = (PdfFormatOptions)FrmtOptions;
@@ -235,7 +235,7 @@ namespace FileStorage
 			// which the result now owns.
 			for (int i = fisrtIndex; i < fisrtIndex + aPageCount; i++)
 			{
-				((ImGearPDFDocumentPageArray)result.Pages).AddPage(null);
+				((ImGearPDFDocumentPageArray)result.Pages).AddInternal(null);
 			}
 
 			// WriteDocument reads ActualStart and ActualCount back to know which pages of the
@@ -243,20 +243,20 @@ namespace FileStorage
 			result.ActualStart = fisrtIndex;
 			result.ActualCount = aPageCount;
 
-			result.Metadata.Format = ImGearMetadataFormats.PDF;
+			result.Metadata.Format = ImGearMetadataFormats.ImGearPDF;
 			result.Metadata.Child = new ImGearMetadataTree(
-				ImGearMetadataFormats.PDF, (int)ImGearMetadataFormats.PDF);
+				ImGearMetadataFormats.ImGearPDF, (int)ImGearMetadataFormats.ImGearPDF);
 
 			return result;
 		}
 
-		public override void WriteDocument(ImGearDocument Doc, DataStream IOStream,
+		public override void WriteDocument(ImGearDocument Doc, EndianStream IOStream,
 			int StartPageFile, ImGearCompressions Compression, ImGearSavingModes SaveMode,
          ImGearSaveOptions SaveOptions, FormatOptions FrmtOptions)
 		{
 			if (Compression == ImGearCompressions.NONE)
 			{
-				Compression = ImGearCompressions.UNKNOWN;
+				Compression = ImGearCompressions.AUTO;
 			}
 
 			PdfFormatOptions _fOptions = (PdfFormatOptions)FrmtOptions;
@@ -269,12 +269,12 @@ namespace FileStorage
 
 			if (SaveMode != ImGearSavingModes.OVERWRITE)
 			{
-				switch (ImGearPDF.GetMetadataFormat(IOStream))
+				switch (ImGearPDF.GetFileFormat(IOStream))
 				{
 					case ImGearMetadataFormats.PDFX:
 						real_document = PdfDocument.OpenStreamWithPassword(IOStream, Password);
 						break;
-					case ImGearMetadataFormats.PDF:
+					case ImGearMetadataFormats.ImGearPDF:
                   real_document = PdfDocument.GetRealPDFDocument(IOStream, _fOptions.TargetPassword, _fOptions.TargetGetDefaultPwd, _fOptions.CachingType, _fOptions.EnableLayers);
 						break;
 				}
@@ -296,7 +296,7 @@ namespace FileStorage
 			else if (null != Doc)
 			{
 				doc_document = PdfDocument.Create();
-				ImGearColorSpaceIDs forceColorspace = ImGearColorSpaceIDs.AUTO_DETECT;
+				ImGearColorSpaceIDs forceColorspace = ImGearColorSpaceIDs.NONE;
 				if (null != SaveOptions)
 				{
 					forceColorspace = SaveOptions.ForceColorspace;
@@ -383,10 +383,10 @@ namespace FileStorage
 		public override bool CanWrite(ImGearPage Page, ImGearCompressions Compression,
 			ImGearSaveOptions SaveOptions)
 		{
-			return ImGearPDF.SaveToPDF(Page, Compression, SaveOptions);
+			return ImGearPDF.WritePDFToFile(Page, Compression, SaveOptions);
 		}
 
-		private class PdfFormatOptions : FormatOptions
+		private partial class PdfFormatOptions : FormatOptions
 		{
 			public PdfFormatOptions()
 			{

@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.Collections;
 using System.IO;
 using System.Runtime.InteropServices;
@@ -334,7 +335,7 @@ namespace FileStorage
 									imageObject.ID = index;
 									imageObject.CoordinatesType = 1;
 									imageObject.Item = image;
-									imageObject.ItemElementName = ItemChoiceType.Image;
+									imageObject.ItemElementName = ItemChoiceType.IMAGE;
 									artPage.ARTGroup[0].Objects[index] = imageObject;
 								}
 								converted = true;
@@ -352,7 +353,7 @@ namespace FileStorage
 								rectangleObject.ID = index;
 								rectangleObject.CoordinatesType = 1;
 								rectangleObject.Item = rectangle;
-								rectangleObject.ItemElementName = ItemChoiceType.Rectangle;
+								rectangleObject.ItemElementName = ItemChoiceType.RECTANGLE;
 								artPage.ARTGroup[0].Objects[index] = rectangleObject;
 								converted = true;
 								break;
@@ -369,7 +370,7 @@ namespace FileStorage
 								ellipseObject.ID = index;
 								ellipseObject.CoordinatesType = 1;
 								ellipseObject.Item = ellipse;
-								ellipseObject.ItemElementName = ItemChoiceType.Ellipse;
+								ellipseObject.ItemElementName = ItemChoiceType.ELLIPSE;
 								artPage.ARTGroup[0].Objects[index] = ellipseObject;
 								converted = true;
 								break;
@@ -389,7 +390,7 @@ namespace FileStorage
 								lineObject.ID = index;
 								lineObject.CoordinatesType = 1;
 								lineObject.Item = line;
-								lineObject.ItemElementName = ItemChoiceType.Line;
+								lineObject.ItemElementName = ItemChoiceType.LINE;
 								artPage.ARTGroup[0].Objects[index] = lineObject;
 								converted = true;
 								break;
@@ -409,7 +410,7 @@ namespace FileStorage
 								polylineObject.ID = index;
 								polylineObject.CoordinatesType = 1;
 								polylineObject.Item = polyline;
-								polylineObject.ItemElementName = ItemChoiceType.Polyline;
+								polylineObject.ItemElementName = ItemChoiceType.POLYLINE;
 								artPage.ARTGroup[0].Objects[index] = polylineObject;
 								converted = true;
 								break;
@@ -427,7 +428,7 @@ namespace FileStorage
 								polygonObject.ID = index;
 								polygonObject.CoordinatesType = 1;
 								polygonObject.Item = polygon;
-								polygonObject.ItemElementName = ItemChoiceType.Polygon;
+								polygonObject.ItemElementName = ItemChoiceType.POLYGON;
 								artPage.ARTGroup[0].Objects[index] = polygonObject;
 								converted = true;
 								break;
@@ -454,7 +455,7 @@ namespace FileStorage
 									richTextObject.ID = index;
 									richTextObject.CoordinatesType = 1;
 									richTextObject.Item = richText;
-									richTextObject.ItemElementName = ItemChoiceType.RichText;
+									richTextObject.ItemElementName = ItemChoiceType.RICH_TEXT;
 									artPage.ARTGroup[0].Objects[index] = richTextObject;
 								}
 								else
@@ -477,7 +478,7 @@ namespace FileStorage
 									textObject.ID = index;
 									textObject.CoordinatesType = 1;
 									textObject.Item = text;
-									textObject.ItemElementName = ItemChoiceType.Text;
+									textObject.ItemElementName = ItemChoiceType.TEXT;
 									artPage.ARTGroup[0].Objects[index] = textObject;
 								}
 								converted = true;
@@ -516,7 +517,7 @@ namespace FileStorage
 					ImGearARTMarkObjectXML markObject = pageXml.ARTGroup[group].Objects[item];
 					switch (markObject.ItemElementName)
 					{
-						case ItemChoiceType.Image:
+						case ItemChoiceType.IMAGE:
 						{
 							ImGearARTImageXML image = (ImGearARTImageXML)markObject.Item;
 							annot = new PdfAnnotation(CPDPage_CreateAnnotation(m_handle, new ImGearPDFAtom("3D").m_handle, GetAnnotRect(image.Bounds.X, image.Bounds.Y, image.Bounds.Width, image.Bounds.Height, pageXml.Orientation)));
@@ -568,9 +569,9 @@ namespace FileStorage
 								{
 									scaledHeight = 1;
 								}
-								ImGearProcessing.Resize(vectPage, scaledWidth, scaledHeight, ImGearInterpolationOptions.GetDefault(ImGearInterpolations.DEFAULT));
+								ImGearProcessing.Resize(vectPage, scaledWidth, scaledHeight, ImGearInterpolationOptions.GetDefault(ImGearInterpolations.NONE));
 								ImGearPage raster = ((ImGearVectorPage)vectPage).Rasterize();
-								ImGearProcessing.Resize(vectPage, width, height, ImGearInterpolationOptions.GetDefault(ImGearInterpolations.DEFAULT));
+								ImGearProcessing.Resize(vectPage, width, height, ImGearInterpolationOptions.GetDefault(ImGearInterpolations.NONE));
 								byte[] content = new byte[0];
 								ImGearPDFBasDict resources = new ImGearPDFBasDict(m_PDFDoc, false, 1);
 								SetAppearance(dict, bbox, content, resources, raster);
@@ -582,7 +583,7 @@ namespace FileStorage
 							}
 							break;
 						}
-						case ItemChoiceType.Rectangle:
+						case ItemChoiceType.RECTANGLE:
 						{
 							ImGearARTRectangleXML rectangle = (ImGearARTRectangleXML)markObject.Item;
 							annot = new PdfAnnotation(CPDPage_CreateAnnotation(m_handle, new ImGearPDFAtom("Square").m_handle, GetAnnotRect(rectangle.Bounds.X, rectangle.Bounds.Y, rectangle.Bounds.Width, rectangle.Bounds.Height, pageXml.Orientation)));
@@ -615,7 +616,7 @@ namespace FileStorage
 							}
 							break;
 						}
-						case ItemChoiceType.Ellipse:
+						case ItemChoiceType.ELLIPSE:
 						{
 							ImGearARTEllipseXML ellipse = (ImGearARTEllipseXML)markObject.Item;
 							annot = new PdfAnnotation(CPDPage_CreateAnnotation(m_handle, new ImGearPDFAtom("Circle").m_handle, GetAnnotRect(ellipse.Bounds.X, ellipse.Bounds.Y, ellipse.Bounds.Width, ellipse.Bounds.Height, pageXml.Orientation)));
@@ -648,7 +649,7 @@ namespace FileStorage
 							}
 							break;
 						}
-						case ItemChoiceType.Line:
+						case ItemChoiceType.LINE:
 						{
 							ImGearARTLineXML line = (ImGearARTLineXML)markObject.Item;
 							annot = new PdfAnnotation(CPDPage_CreateAnnotation(m_handle, new ImGearPDFAtom("Line").m_handle, GetAnnotRect(line.Bounds.X, line.Bounds.Y, line.Bounds.Width, line.Bounds.Height, pageXml.Orientation)));
@@ -679,7 +680,7 @@ namespace FileStorage
 							}
 							break;
 						}
-						case ItemChoiceType.Polyline:
+						case ItemChoiceType.POLYLINE:
 						{
 							ImGearARTPolylineXML polyline = (ImGearARTPolylineXML)markObject.Item;
 							annot = new PdfAnnotation(CPDPage_CreateAnnotation(m_handle, new ImGearPDFAtom("PolyLine").m_handle, GetAnnotRect(polyline.Bounds.X, polyline.Bounds.Y, polyline.Bounds.Width, polyline.Bounds.Height, pageXml.Orientation)));
@@ -710,7 +711,7 @@ namespace FileStorage
 							}
 							break;
 						}
-						case ItemChoiceType.Polygon:
+						case ItemChoiceType.POLYGON:
 						{
 							ImGearARTPolygonXML polygon = (ImGearARTPolygonXML)markObject.Item;
 							annot = new PdfAnnotation(CPDPage_CreateAnnotation(m_handle, new ImGearPDFAtom("Polygon").m_handle, GetAnnotRect(polygon.Bounds.X, polygon.Bounds.Y, polygon.Bounds.Width, polygon.Bounds.Height, pageXml.Orientation)));
@@ -740,7 +741,7 @@ namespace FileStorage
 							}
 							break;
 						}
-						case ItemChoiceType.Text:
+						case ItemChoiceType.TEXT:
 						{
 							ImGearARTTextXML text = (ImGearARTTextXML)markObject.Item;
 							annot = new PdfAnnotation(CPDPage_CreateAnnotation(m_handle, new ImGearPDFAtom("FreeText").m_handle, GetAnnotRect(text.Bounds.X, text.Bounds.Y, text.Bounds.Width, text.Bounds.Height, pageXml.Orientation)));
@@ -759,7 +760,7 @@ namespace FileStorage
 								IGPDFRotationValues rotation = RotationMath.SubtractRotation(this.Rotation, RotationMath.OrientationIntToRotation(pageXml.Orientation, true));
 								if (rotation != IGPDFRotationValues.VALUE_0)
 								{
-									ImGearOrientation orientation = ImGearOrientation.a((ImGearOrientationModes)text.Orientation, RotationMath.RotationToOrientation(rotation, false));
+									ImGearOrientation orientation = ImGearOrientation.CombineModes((ImGearOrientationModes)text.Orientation, RotationMath.RotationToOrientation(rotation, false));
 									SetRotateValue(dict, (int)orientation.Value);
 								}
 								else
@@ -809,7 +810,7 @@ namespace FileStorage
 							}
 							break;
 						}
-						case ItemChoiceType.RichText:
+						case ItemChoiceType.RICH_TEXT:
 						{
 							ImGearARTRichTextXML richText = (ImGearARTRichTextXML)markObject.Item;
 							annot = new PdfAnnotation(CPDPage_CreateAnnotation(m_handle, new ImGearPDFAtom("FreeText").m_handle, GetAnnotRect(richText.Bounds.X, richText.Bounds.Y, richText.Bounds.Width, richText.Bounds.Height, pageXml.Orientation)));
@@ -827,7 +828,7 @@ namespace FileStorage
 								IGPDFRotationValues rotation = RotationMath.SubtractRotation(this.Rotation, RotationMath.OrientationIntToRotation(pageXml.Orientation, true));
 								if (rotation != IGPDFRotationValues.VALUE_0)
 								{
-									ImGearOrientation orientation = ImGearOrientation.a((ImGearOrientationModes)richText.Orientation, RotationMath.RotationToOrientation(rotation, false));
+									ImGearOrientation orientation = ImGearOrientation.CombineModes((ImGearOrientationModes)richText.Orientation, RotationMath.RotationToOrientation(rotation, false));
 									SetRotateValue(dict, (int)orientation.Value);
 								}
 								else
@@ -2577,7 +2578,7 @@ namespace FileStorage
 			}
 		}
 
-		public void SaveAs(ImGearPDFSaveFlags flags, int left, int right, b.DataStream monitor)
+		public void SaveAs(ImGearPDFSaveFlags flags, int left, int right, EndianStream monitor)
 		{
 			try
 			{
@@ -2610,7 +2611,7 @@ namespace FileStorage
 			}
 		}
 
-		public void ExportPostScript(ImGearPSType type, ImGearPSLevel level, ImGearPDFTextEncoding encoding, b.DataStream monitor)
+		public void ExportPostScript(ImGearPSType type, ImGearPSLevel level, ImGearPDFTextEncoding encoding, EndianStream monitor)
 		{
 			ImGearRectangle rect = new ImGearRectangle(612,792);
 

@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.Text;
 using System.Runtime.InteropServices;
 
@@ -8,7 +9,7 @@ namespace FileStorage
     /// Wraps a native PostScript-to-PDF engine. The constructor sets all resource, font, profile,
     /// startup, VM and temp paths, and then initialises the engine.
     /// </summary>
-    internal class PostScriptEngine : ImageGear.Formats.PDF.ImGearPDFObject
+    internal partial class PostScriptEngine : ImageGear.Formats.PDF.ImGearPDFObject
     {
         #region Private Constants
         private static readonly string ATMFile = @"superatm.db";
@@ -191,26 +192,26 @@ namespace FileStorage
         /// <summary>
         /// Converts PostScript file within a buffer to PDF
         /// </summary>
-        public b.DataStream ConvertToPdfStream(b.DataStream inBuffer, int firstPageValue, int lastPageValue, string flagsValue, bool noSave)
+        public EndianStream ConvertToPdfStream(EndianStream inBuffer, int firstPageValue, int lastPageValue, string flagsValue, bool noSave)
         {
             long oldPosition = 0;
-            b.DataStream outBuffer = null;
+            EndianStream outBuffer = null;
 
             try
             {
                 // The caller's stream position is saved and restored in finally, so the stream
                 // comes back unchanged even when conversion fails.
                 oldPosition = inBuffer.Position;
-                inBuffer.a(ImageGear.Core.IGByteOrder.LittleEndian);
+                inBuffer.ByteOrder = ImageGear.Core.IGByteOrder.LITTLE_ENDIAN;
                 // The length is measured by seeking to the end. It is cast to int, so streams over
                 // 2 GB overflow this value.
-                inBuffer.Seek(0, ImageGear.Core.IGSeekOrigin.End);
+                inBuffer.Seek(0, ImageGear.Core.IGSeekOrigin.END);
                 int inBufLength = (int)inBuffer.Position;
                 // The read starts from the saved position but asks for the full stream length.
                 // When the position is not 0, fewer bytes remain than requested.
-                inBuffer.Seek(oldPosition, ImageGear.Core.IGSeekOrigin.Begin);
+                inBuffer.Seek(oldPosition, ImageGear.Core.IGSeekOrigin.BEGIN);
 
-                byte[] inputBuf = inBuffer.c(inBufLength);
+                byte[] inputBuf = inBuffer.ReadBytes(inBufLength);
 
                 // The first call passes a null output buffer and length 0 and uses the return
                 // value as the required size. The second call then converts into a buffer of
@@ -222,8 +223,8 @@ namespace FileStorage
 
                 // The output stream is read-only over psBuffer and is rewound to the start for the
                 // caller. It is null if any step throws.
-                outBuffer = b.DataStream.a(psBuffer, 0, psBufferLength, ImageGear.Core.IGStreamAccess.Read);
-                outBuffer.Seek(0, ImageGear.Core.IGSeekOrigin.Begin);
+                outBuffer = EndianStream.OpenBuffer(psBuffer, 0, psBufferLength, ImageGear.Core.IGStreamAccess.READ);
+                outBuffer.Seek(0, ImageGear.Core.IGSeekOrigin.BEGIN);
             }
             catch (Exception e)
             {
@@ -231,7 +232,7 @@ namespace FileStorage
             }
             finally
             {
-                inBuffer.Seek(oldPosition, ImageGear.Core.IGSeekOrigin.Begin);
+                inBuffer.Seek(oldPosition, ImageGear.Core.IGSeekOrigin.BEGIN);
             }
 
             return outBuffer;

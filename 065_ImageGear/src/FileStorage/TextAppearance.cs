@@ -2,7 +2,6 @@ using System;
 using System.Runtime.InteropServices;
 using ImageGear.Formats.PDF;
 using System.Text;
-using ImageGear.Core.Transform;
 
 namespace FileStorage
 {
@@ -79,7 +78,7 @@ namespace FileStorage
             {
                 // Failures are handed to a rather than thrown from here, and the same holds for
                 // every other wrapper in this class.
-                this.a(oException);
+                this.OnGearException(oException);
             }
         }
 
@@ -118,7 +117,7 @@ namespace FileStorage
             }
             catch (Exception oException)
             {
-                this.a(oException);
+                this.OnGearException(oException);
             }
         }
 
@@ -132,7 +131,7 @@ namespace FileStorage
             }
             catch (Exception oException)
             {
-                this.a(oException);
+                this.OnGearException(oException);
             }
         }
 
@@ -163,7 +162,7 @@ namespace FileStorage
             }
             catch (Exception oException)
             {
-                this.a(oException);
+                this.OnGearException(oException);
             }
         }
     }

@@ -1,4 +1,5 @@
 using System;
+using App.Metadata;
 using System.IO;
 using System.Runtime.InteropServices;
 using System.Text;
@@ -55,7 +56,7 @@ namespace ImageGear.Formats
             {
                 get
                 {
-                    return base.m_Pages;
+                    return base.PageArray;
                 }
             }
 
@@ -88,15 +89,15 @@ namespace ImageGear.Formats
                 {
                     if (disposing)
                     {
-                        if (base.m_Pages != null)
-                            ((ImGearPDFDocumentPageArray)base.m_Pages).Dispose();
+                        if (base.PageArray != null)
+                            ((ImGearPDFDocumentPageArray)base.PageArray).Dispose();
                         if (PDFDoc != null)
                             PDFDoc.Dispose();
 
                     }
                     
                     // Let the base know we're disposed.
-                    base.m_Pages = null;
+                    base.PageArray = null;
                     this.pdfDoc = null;
                 }
                 mDisposed = true;
@@ -354,7 +355,7 @@ namespace ImageGear.Formats
                 {
                     // Placeholder null entries keep the managed page array the same length as the
                     // native document, so pages load lazily later.
-                    pageArray.InsertPage (start + i, null);
+                    pageArray.InsertInternal (start + i, null);
                     // ActualCount grows with each inserted page so Clone and ApplyActualRange copy
                     // them too.
                     ++ActualCount;
@@ -400,7 +401,7 @@ namespace ImageGear.Formats
                 // streams from the file-based Save for the same-document case.
                 if (!stream.CanWrite)
                 {
-                    ImGearException.ThrowError (ImGearErrorCodes.IG_ERROR_INVALID_ARG, "Read-only stream isn't allowed.", 0, 0);
+                    ImGearException.ThrowError (ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Read-only stream isn't allowed.", 0, 0);
                 }
                 SaveToStream (stream, format, startPageInStream, startPage, pageCount, saveMode);
             }
@@ -408,9 +409,9 @@ namespace ImageGear.Formats
                 int startPageInFile, int startPage, int pageCount, ImGearSavingModes saveMode)
             {
                 bool needsFlushing = true;
-                // The DataStream wrapper is disposed by the using block even on the path that
+                // The EndianStream wrapper is disposed by the using block even on the path that
                 // disposes it early.
-                using (b.DataStream outputStream = b.DataStream.FromStream(stream))
+                using (EndianStream outputStream = EndianStream.WrapStream(stream))
                 {
                     // Get PDF parameters
                     string password = (string)ImGearFileFormats.Filters.Get(ImGearFormats.PDF).Parameters.GetByName("Password").Value;
@@ -433,7 +434,7 @@ namespace ImageGear.Formats
                     {
                         // A missing translator format throws ImGearException; it is swallowed so
                         // PDF saving still works without it.
-                        psf = ImGearFileFormats.Filters.Get(ImGearFormats.PS_PDF_TRANSLATOR);
+                        psf = ImGearFileFormats.Filters.Get(ImGearFormats.PS);
                     }
                     catch (ImGearException)
                     {
@@ -453,7 +454,7 @@ namespace ImageGear.Formats
                     PdfDocument newDoc = null;
                     IGNativeSaveModes saveFlag = IGNativeSaveModes.OVERWRITE;
                     
-                    if (saveMode == ImGearSavingModes.FULL_SAVE)
+                    if (saveMode == ImGearSavingModes.OVERWRITE)
                     {
                         // A full range saves this document directly; a partial range copies just
                         // those pages into a temporary document.
@@ -470,13 +471,13 @@ namespace ImageGear.Formats
                     {
                         // The current content of the output stream decides the target: an existing
                         // PDF, a PostScript file to convert, or neither.
-                        switch (ImGearPDF.DetectFormat (outputStream))
+                        switch (ImGearPDF.GetFileFormat(outputStream))
                         {
-                        case ImGearMetadataFormats.Pdf:
+                        case ImGearMetadataFormats.ImGearPDF:
                             newDoc = PdfDocument.OpenStreamWithPassword(outputStream, password);
                             mergeDoc = newDoc;
                             break;
-                        case ImGearMetadataFormats.PsPdfTranslator:
+                        case ImGearMetadataFormats.ImGearPS:
                             newDoc = PdfDocument.ConvertPostScriptStream(outputStream, width, height, jobOptionsFile, autoPosition);
                             mergeDoc = newDoc;
                             break;
@@ -497,18 +498,18 @@ namespace ImageGear.Formats
                     
                         switch (saveMode)
                         {
-                            case ImGearSavingModes.SAVE_APPEND:
+                            case ImGearSavingModes.APPEND:
                                 // Append always goes after the target's last page, whatever start
                                 // position the caller gave.
                                 startPageInFile = -2;
                                 mergeDoc.InsertPages(startPageInFile, PDFDoc, startPage, pageCount, 0);
                                 saveFlag = IGNativeSaveModes.APPEND;
                                 break;
-                            case ImGearSavingModes.SAVE_INSERT:
+                            case ImGearSavingModes.INSERT:
                                 mergeDoc.InsertPages(startPageInFile, PDFDoc, startPage, pageCount, 0);
                                 saveFlag = IGNativeSaveModes.INSERT;
                                 break;
-                            case ImGearSavingModes.SAVE_REPLACE:
+                            case ImGearSavingModes.REPLACE:
                                 mergeDoc.ReplacePages(startPageInFile, PDFDoc, startPage, pageCount, true);
                                 saveFlag = IGNativeSaveModes.REPLACE;
                                 break;
@@ -520,7 +521,7 @@ namespace ImageGear.Formats
                     // instead.
                     if (outputStream.BaseIO.CanWrite)
                     {
-                        outputStream.Rewind();
+                        outputStream.Seek(0, IGSeekOrigin.BEGIN);
                         if (format == ImGearSavingFormats.PDF || (int)format == AlternatePdfFormat)
                             mergeDoc.SaveDocument (saveFlags, saveMajor, saveMinor, outputStream);
                         else if (format == ImGearSavingFormats.PS_PDF_TRANSLATOR || (int)format == AlternatePsPdfTranslatorFormat)
@@ -738,7 +739,7 @@ namespace ImageGear.Formats
             /// </param>
             public void ExtractText (int startPageNumber, int pageCount, ImGearPDFContextFlags options, Stream outputStream)
             {
-                b.DataStream filePtr = b.DataStream.FromStream(outputStream);
+                EndianStream filePtr = EndianStream.WrapStream(outputStream);
 
                 ImGearPDFWordFinder wordFinder = null;
                 ImGearPDFWord croc = null;
@@ -752,13 +753,13 @@ namespace ImageGear.Formats
                 // Only the start page is checked; the loop end below is clamped to the document's
                 // page count.
                 if (startPageNumber < 0 || startPageNumber >= Pages.Count)
-                    ImGearException.ThrowError(ImGearErrorCodes.IG_ERROR_INVALID_ARG);
+                    ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                 // Converted to an absolute page number in the underlying document.
                 startPageNumber += ActualStart;
 
                 try
                 {
-                    wordFinder = new ImGearPDFWordFinder (this, ImGearPDFWordFinderVersion.Current, options);
+                    wordFinder = new ImGearPDFWordFinder (this, ImGearPDFWordFinderVersion.LATEST_VERSION, options);
                     // The loop end is clamped to PDFDoc.PageCount, so a too-large pageCount just
                     // stops at the last page.
                     for (currPage = startPageNumber; currPage < System.Math.Min (startPageNumber + pageCount, PDFDoc.PageCount); ++currPage)
@@ -808,7 +809,7 @@ namespace ImageGear.Formats
                                 if (currPage != startPageNumber)
                                 {
                                     oldPositionOfCharWrite = currentCharsPos + croc.Length;
-                                    filePtr.WriteByte (0x0d); filePtr.WriteByte (0x0a);
+                                    filePtr.WriteByteValue (0x0d); filePtr.WriteByteValue (0x0a);
                                 }
                                 else
                                     oldPositionOfCharWrite = currentCharsPos + txt.Length;
@@ -818,10 +819,10 @@ namespace ImageGear.Formats
                                 // Only XY order keeps line breaks; default order joins lines with
                                 // a space.
                                 if (options == ImGearPDFContextFlags.XY_ORDER) {
-                                    filePtr.WriteByte (0x0d); filePtr.WriteByte (0x0a);
+                                    filePtr.WriteByteValue (0x0d); filePtr.WriteByteValue (0x0a);
                                 }
                                 else {
-                                    filePtr.WriteByte (0x20);
+                                    filePtr.WriteByteValue (0x20);
                                     oldPositionOfCharWrite += txt.Length;
                                 }
                             }
@@ -830,7 +831,7 @@ namespace ImageGear.Formats
                                 // A space is added only when there is a horizontal gap after the
                                 // previous word.
                                 if (xBeg > lastXEnd)
-                                    filePtr.WriteByte (0x20);
+                                    filePtr.WriteByteValue (0x20);
                                 oldPositionOfCharWrite += croc.Length;
                             }
                             lastYTop = yTop;
@@ -851,7 +852,7 @@ namespace ImageGear.Formats
                         wordFinder.ReleaseWordList (currPage);
                     }
                     // Re-position PDF data read pointer
-                    filePtr.Seek(0, IGSeekOrigin.Begin);
+                    filePtr.Seek(0, IGSeekOrigin.BEGIN);
                 }
                 catch (ImGearException e)
                 {
@@ -901,7 +902,7 @@ namespace ImageGear.Formats
                 ImGearPDFDocumentPageArray newPageArray = new ImGearPDFDocumentPageArray ();
                 // Placeholders match the copied count so pages load lazily in the clone.
                 for (int i=0; i < ActualCount; i++)
-                     newPageArray.AddPage (null);
+                     newPageArray.AddInternal(null);
 
                 return new ImGearPDFDocument (newDoc, newMetadata, newPageArray);
             }

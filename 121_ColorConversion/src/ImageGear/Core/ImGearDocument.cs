@@ -70,7 +70,13 @@ namespace ImageGear.Core
 		}
 		public System.Collections.IEnumerator GetEnumerator()
 		{
-			return Items.GetEnumerator();
+			return PagesEnum;
+		}
+		// The enumerator of the pages; a document that loads its pages on demand (the PDF
+		// document's page array) gives its own.
+		internal virtual System.Collections.IEnumerator PagesEnum
+		{
+			get { return Items.GetEnumerator(); }
 		}
 		public virtual int Add(ImGearPage page) 
 		{ 

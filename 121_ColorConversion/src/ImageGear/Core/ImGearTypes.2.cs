@@ -662,7 +662,11 @@ namespace ImageGear.Core
         // document was laid out again, and a pagination that failed.
         UnsupportedModel,
         ImGearErrorVectorPageObsolete,
-        ImGearErrorWordDocPaginationError
+        ImGearErrorWordDocPaginationError,
+        // Named by the PDF add-on (065/127): the engine could not open a document, and an
+        // operation that the document's permissions refuse.
+        FILE_OPEN_FAILED,
+        OPERATION_NOT_PERMITTED
 
     };
 

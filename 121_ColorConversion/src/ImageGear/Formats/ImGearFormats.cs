@@ -68,5 +68,11 @@ namespace ImageGear.Formats
         // Named by the Office add-on (186): its presentation format; a new value, only its uniqueness matters
         // (taken from 2401 up so that other additions do not meet it).
         OfficePPTX = 2401,
+        // Named by the PDF add-on (065/127): the JBIG2 and U3D filters and the container filter that
+        // holds the document password. No source gives their numbers; only uniqueness matters here
+        // (taken from 2501 up so that other additions do not meet them).
+        JBIG2 = 2501,
+        U3D = 2502,
+        CONTAINER = 2503,
     }
 }

@@ -130,5 +130,8 @@ namespace ImageGear.Formats
         // Named by the extra raster formats (part 023).
         ImGearSCI = (int)ImGearFormats.SCI,
         ImGearMODCA = (int)ImGearFormats.MODCA,
+        // Named by the PDF add-on (065/127): a PDF/X document. No source gives its number; only
+        // uniqueness matters here.
+        PDFX = 1062,
     }
 }

@@ -20,5 +20,8 @@ namespace ImageGear.Formats
         IG_IO_IGA = (int)ImGearFormats.IG_IO_IGA | ((int)ImGearCompressions.AUTO << 16),
         // Named by the DICOM add-on (093): a presentation state is saved as an uncompressed DICOM file.
         DICOM = (int)ImGearFormats.DICOM | ((int)ImGearCompressions.NONE << 16),
+        // Named by the PDF add-on (065/127): a PDF document, and PostScript through the PDF engine.
+        PDF = (int)ImGearFormats.PDF | ((int)ImGearCompressions.AUTO << 16),
+        PS_PDF_TRANSLATOR = (int)ImGearFormats.PS | ((int)ImGearCompressions.AUTO << 16),
     }
 }

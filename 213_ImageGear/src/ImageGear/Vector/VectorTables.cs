@@ -198,6 +198,8 @@ namespace ImageGear.Vector
 		WINAPI        = 0x00000002,
 		///	<summary>DIRECT3D</summary>
 		DIRECT3D      = 0x00000003,
+		///	<summary>3D graphics (named by the PDF add-on's 3D annotations; a new value).</summary>
+		GRAPHICS_3D   = 0x00000004,
         }
 
     ///	<summary>Enumerator values: XY, YZ, XZ.</summary>

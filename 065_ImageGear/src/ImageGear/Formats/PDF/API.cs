@@ -3,7 +3,7 @@
 using System;
 using System.Runtime.InteropServices;
 using System.Runtime.CompilerServices;
-using b;
+using App.Metadata;
 using FileStorage;
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -184,17 +184,17 @@ namespace ImageGear.Formats.PDF
       // Zero or negative tile sizes are refused before any buffer is allocated.
       if( ( size.cX <= 0 ) || ( size.cY <= 0 ) )
       {
-        ImGearException.ThrowError( ImGearErrorCodes.ParameterError, "Tile size must be positive." );
+        ImGearException.ThrowError( ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Tile size must be positive." );
       }
 
       if( ( resolutionX <= 0.0 ) || ( resolutionY <= 0.0 ) )
       {
-        ImGearException.ThrowError( ImGearErrorCodes.ParameterError, "Resolution must be positive." );
+        ImGearException.ThrowError( ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Resolution must be positive." );
       }
 
       ImGearRGBQuad[] palette = null;
       int[] channelDepths = null;
-      ImGearColorSpaceIDs csid = ImGearColorSpaceIDs.CS_RGB;
+      ImGearColorSpaceIDs csid = ImGearColorSpaceIDs.RGB;
       // Only depths 1, 8, 24 and 32 are accepted; 1 and 8 are grey with a linear palette, 24 is
       // RGB and 32 is CMYK.
       switch( bitDepth )
@@ -202,7 +202,7 @@ namespace ImageGear.Formats.PDF
         case 1:
           channelDepths = new int[1];
           channelDepths[0] = 1;
-          csid = ImGearColorSpaceIDs.CS_GRAY;
+          csid = ImGearColorSpaceIDs.Grayscale;
           palette = new ImGearRGBQuad[2];
 
           for( int i = 0; i < palette.Length; i++ )
@@ -217,7 +217,7 @@ namespace ImageGear.Formats.PDF
         case 8:
           channelDepths = new int[1];
           channelDepths[0] = 8;
-          csid = ImGearColorSpaceIDs.CS_GRAY;
+          csid = ImGearColorSpaceIDs.Grayscale;
           palette = new ImGearRGBQuad[256];
 
           for( int i = 0; i < palette.Length; i++ )
@@ -231,17 +231,17 @@ namespace ImageGear.Formats.PDF
         case 24:
           channelDepths = new int[3];
           channelDepths[0] = channelDepths[1] = channelDepths[2] = 8;
-          csid = ImGearColorSpaceIDs.CS_RGB;
+          csid = ImGearColorSpaceIDs.RGB;
           break;
 
         case 32:
           channelDepths = new int[4];
           channelDepths[0] = channelDepths[1] = channelDepths[2] = channelDepths[3] = 8;
-          csid = ImGearColorSpaceIDs.CS_CMYK;
+          csid = ImGearColorSpaceIDs.CMYK;
           break;
 
         default:
-          ImGearException.ThrowError( ImGearErrorCodes.Unsupported );
+          ImGearException.ThrowError( ImGearErrorCodes.NOT_IMPLEMENTED_YET );
           break;
       }//switch( bitDepth )
 
@@ -284,7 +284,7 @@ namespace ImageGear.Formats.PDF
     /// Implements cloning of the PDFpage object
     /// </summary>    
     /// <returns>Returns clone of PDFpage</returns>    
-    internal override object GetNativeContent( )
+    internal override object SaveState( )
     {
       return PDFPage.ExportArtPage( );
     }//GetNativeContent( )    
@@ -293,7 +293,7 @@ namespace ImageGear.Formats.PDF
     /// <summary>
     /// Set cloned native page objects to PDFpage
     /// </summary>    
-    internal override void SetNativeData( object dest, object destInfo )
+    internal override void RestoreState( object dest, object destInfo )
     {
       PDFPage.ImportArtPage( dest, destInfo );
     }//SetNativeData( )    
@@ -303,7 +303,7 @@ namespace ImageGear.Formats.PDF
     /// Rasterizes the PDF page using the print depth and print resolution.
     /// </summary>
     /// <returns>Returns a raster page that represents the PDF page.</returns>
-    internal override ImGearRasterPage RasterizeForPrint()
+    internal override ImGearRasterPage CreateRasterPage()
     {
       // Printing uses its own depth and resolution parameters, kept separate from the screen
       // Rasterize ones.
@@ -320,7 +320,7 @@ namespace ImageGear.Formats.PDF
     /// Internal method. Sets a new rotation value changing the PDF page rotation value.
     /// </summary>    
     /// <param name="request">Rotation request.</param>   
-    internal override void Rotate( RotationRequest request )
+    internal override void AcceptRotate( IRotationSettings request )
     {
       int newRot = ( int )request.Angle;
       int oldRot = ( int )m_pdfPage.Rotation;
@@ -340,11 +340,11 @@ namespace ImageGear.Formats.PDF
       if( ( newRot == 90 ) || ( newRot == 270 ) )
       {
         // swap width and height in ImGearPage information
-        ImGearDIB newDIB = ImGearDIB.a( DIB.Height, DIB.Width, DIB.ColorSpace, DIB.ChannelDepths, false );
+        ImGearDIB newDIB = ImGearDIB.Create( DIB.Height, DIB.Width, DIB.ColorSpace, DIB.ChannelDepths, false );
         // The old DIB's properties are carried over to the new swapped-size DIB before it replaces
         // the current one.
-        ImGearDIB.a( newDIB, DIB );
-        base.a( newDIB );
+        ImGearDIB.CopyAttributes( newDIB, DIB );
+        base.InternalDIB = newDIB;
 
         m_pdfPage.Rotate90( );
       }
@@ -447,7 +447,7 @@ namespace ImageGear.Formats.PDF
 
       // The page DIB holds size and resolution only; it is a 24-bit RGB placeholder at DefaultDpi
       // with no rendered pixels.
-      base.a( ImGearDIB.a( width, height, new ImGearColorSpace( ImGearColorSpaceIDs.CS_RGB ), nl, false ) );
+      base.InternalDIB = ImGearDIB.Create( width, height, new ImGearColorSpace( ImGearColorSpaceIDs.RGB ), nl, false );
 
       DIB.ImageResolution.Units = ImGearResolutionUnits.INCHES;
       DIB.ImageResolution.XNumerator = DefaultDpi;
@@ -476,7 +476,7 @@ namespace ImageGear.Formats.PDF
       int height = Math.Abs( ImGearPDF.FixedRoundToInt( rect.Bottom - rect.Top ) );
       int[] nl = { 8, 8, 8 };
 
-      base.a( ImGearDIB.a( width, height, new ImGearColorSpace( ImGearColorSpaceIDs.CS_RGB ), nl, false ) );
+      base.InternalDIB = ImGearDIB.Create( width, height, new ImGearColorSpace( ImGearColorSpaceIDs.RGB ), nl, false );
 
       DIB.ImageResolution.Units = ImGearResolutionUnits.INCHES;
       DIB.ImageResolution.XNumerator = DefaultDpi;
@@ -487,11 +487,11 @@ namespace ImageGear.Formats.PDF
       ImGearPDFDocumentPageArray pdfPages = ( ImGearPDFDocumentPageArray )( object )document.Pages;
       // The new page registers itself in the document's page array at its index and the document's
       // live page count goes up by one.
-      pdfPages.a( PDFPage.IndexInDoc, this );
+      pdfPages.InsertInternal( PDFPage.IndexInDoc, this );
       document.ActualCount++;
 
-      ( ( ImGearMetadataNode )Metadata ).Format = ImGearMetadataFormats.PDF;
-      Metadata.Child = new ImGearMetadataTree( ImGearMetadataFormats.PDF, ( int )ImGearMetadataFormats.PDF );
+      ( ( ImGearMetadataNode )Metadata ).Format = ImGearMetadataFormats.ImGearPDF;
+      Metadata.Child = new ImGearMetadataTree( ImGearMetadataFormats.ImGearPDF, ( int )ImGearMetadataFormats.ImGearPDF );
     }//ImGearPDFPage( )    
 
     /// <summary>
@@ -603,7 +603,7 @@ namespace ImageGear.Formats.PDF
       ImGearRectangle rect = new ImGearRectangle( 0, 0, srcRect.Width, srcRect.Height );
       ImGearArrayRef imgref;
 
-      if( ( object )dib is RowPackedDib )
+      if( ( object )dib is RunLengthDib )
       {
         // Row-packed DIBs get a scratch buffer of one padded row times the height, which the
         // renderer fills and the rows are copied back from afterwards.
@@ -620,22 +620,22 @@ namespace ImageGear.Formats.PDF
 
       // The renderer wrote into the scratch buffer, so each packed row is rebuilt from it one line
       // at a time.
-      if( ( object )dib is RowPackedDib )
+      if( ( object )dib is RunLengthDib )
       {
-        RowPackedDib dib8 = ( RowPackedDib )( object )dib;
+        RunLengthDib dib8 = ( RunLengthDib )( object )dib;
         int stride = DibLineLength( dib8.Width, dib8.BitDepth );
         byte[] srcLine = new byte[stride];
-        int[] tmpLine = ScanlineConverter.b( dib8.Width );
+        int[] tmpLine = PixelStorage.CreateRowBuffer( dib8.Width );
 
         for( int i = 0; i < dib8.Height; i++ )
         {
           // Rows are read at the process-dependent stride, the same one used to size the scratch
           // buffer.
           Array.Copy( ( byte[] )imgref.Content, i * stride, srcLine, 0, stride );
-          ScanlineConverter.a( srcLine, 0, tmpLine, dib8.Width );
-          dib8.a[i] = ScanlineConverter.b( tmpLine );
+          PixelStorage.a( srcLine, 0, tmpLine, dib8.Width );
+          dib8.RowRuns[i] = PixelStorage.PackRow( tmpLine );
         }
-      }//if( dib is RowPackedDib )
+      }//if( dib is RunLengthDib )
     }//DibToPdf( )    
 
     /// <summary>
@@ -744,7 +744,7 @@ namespace ImageGear.Formats.PDF
     /// Applies a new page rectangle: sets the crop box and resizes the page DIB.
     /// </summary>
     /// <param name="request">Page rectangle request.</param>
-    internal override void ApplyRectRequest( PageRectRequest request )
+    internal override void AcceptCrop( IBoundedObject request )
     {
       IGPDFRotationValues rotation = m_pdfPage.Rotation;
       ImGearRectangle rect = PDFCalculateRect( request.Rect );
@@ -753,16 +753,16 @@ namespace ImageGear.Formats.PDF
       CropRect = rect;
       rect = InitialRect( rect, rotation, Math.Abs( rect.Right - rect.Left ), Math.Abs( rect.Top - rect.Bottom ) );
 
-      ImGearDIB newDIB = ImGearDIB.a( Math.Abs( rect.Right - rect.Left ), Math.Abs( rect.Top - rect.Bottom ), DIB.ColorSpace, DIB.ChannelDepths, false );
-      ImGearDIB.a( newDIB, DIB );
-      base.a( newDIB );
+      ImGearDIB newDIB = ImGearDIB.Create( Math.Abs( rect.Right - rect.Left ), Math.Abs( rect.Top - rect.Bottom ), DIB.ColorSpace, DIB.ChannelDepths, false );
+      ImGearDIB.CopyAttributes( newDIB, DIB );
+      base.InternalDIB = newDIB;
     }//ApplyRectRequest( )    
 
     /// <summary>
     /// Draws the PDF page either into a memory buffer or onto a device context.
     /// </summary>
     /// <param name="request">Render request.</param>
-    internal override void Draw( RenderRequest request )
+    internal override void AcceptDraw( IRenderContext request )
     {
       bool incrementalRendering = ( bool )ImGearFileFormats.Filters.Get( ImGearFormats.PDF ).Parameters.GetByName( "IncRend" ).Value;
       ImGearPDFPageDrawMode drawMode = ( ImGearPDFPageDrawMode )ImGearFileFormats.Filters.Get( ImGearFormats.PDF ).Parameters.GetByName( "DrawMode" ).Value;
@@ -797,7 +797,7 @@ namespace ImageGear.Formats.PDF
         {
           // Drawing errors are downgraded to warnings so a failed page render does not abort the
           // caller's paint.
-          ImGearWarning.a( ex.ErrorCode, ex.Message );
+          ImGearWarning.Warning( ex.ErrorCode, ex.Message );
         }
       }
       finally
@@ -902,14 +902,14 @@ namespace ImageGear.Formats.PDF
 
       ImGearRGBQuad[] palette = null;
       int[] ChannelDepths = null;
-      ImGearColorSpaceIDs csid = ImGearColorSpaceIDs.CS_RGB;
+      ImGearColorSpaceIDs csid = ImGearColorSpaceIDs.RGB;
       // Same depth-to-colour-space table as the tile Rasterize; the two must stay in step.
       switch( bitDepth )
       {
         case 1:
           ChannelDepths = new int[1];
           ChannelDepths[0] = 1;
-          csid = ImGearColorSpaceIDs.CS_GRAY;
+          csid = ImGearColorSpaceIDs.Grayscale;
           palette = new ImGearRGBQuad[2];
 
           for( int i = 0; i < palette.Length; i++ )
@@ -923,7 +923,7 @@ namespace ImageGear.Formats.PDF
         case 8:
           ChannelDepths = new int[1];
           ChannelDepths[0] = 8;
-          csid = ImGearColorSpaceIDs.CS_GRAY;
+          csid = ImGearColorSpaceIDs.Grayscale;
           palette = new ImGearRGBQuad[256];
 
           for( int i = 0; i < palette.Length; i++ )
@@ -937,17 +937,17 @@ namespace ImageGear.Formats.PDF
         case 24:
           ChannelDepths = new int[3];
           ChannelDepths[0] = ChannelDepths[1] = ChannelDepths[2] = 8;
-          csid = ImGearColorSpaceIDs.CS_RGB;
+          csid = ImGearColorSpaceIDs.RGB;
           break;
 
         case 32:
           ChannelDepths = new int[4];
           ChannelDepths[0] = ChannelDepths[1] = ChannelDepths[2] = ChannelDepths[3] = 8;
-          csid = ImGearColorSpaceIDs.CS_CMYK;
+          csid = ImGearColorSpaceIDs.CMYK;
           break;
 
         default:
-          ImGearException.ThrowError( ImGearErrorCodes.Unsupported );
+          ImGearException.ThrowError( ImGearErrorCodes.NOT_IMPLEMENTED_YET );
           break;
       }
 
@@ -968,7 +968,7 @@ namespace ImageGear.Formats.PDF
 
       ImGearRectangle RenderingRegion = new ImGearRectangle( result.DIB.Width, result.DIB.Height );
 
-      DibToPdf( result.DIB, RenderingRegion, ImGearOrientationModes.TopLeft, flags );
+      DibToPdf( result.DIB, RenderingRegion, ImGearOrientationModes.TOP_LEFT, flags );
 
       result.Metadata.Child = Metadata.Child.Clone();
 
@@ -1004,7 +1004,7 @@ namespace ImageGear.Formats.PDF
       // an error is raised.
       if( count >= tryCount )
       {
-        ImGearException.ThrowError( ImGearErrorCodes.InvalidValue, "Can't convert fractional resolution value to an integer numerator/denominator pair.", ( int )ImGearParameterNames.Resolution, ( int )resoluton );
+        ImGearException.ThrowError( ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Can't convert fractional resolution value to an integer numerator/denominator pair.", ( int )ImGearParameterNames.Resolution, ( int )resoluton );
       }
 
       // The multiplier is 10 raised to the number of tries, so it overflows int well before 20
@@ -1025,7 +1025,7 @@ namespace ImageGear.Formats.PDF
       ImGearPDFSmoothFlags flags = ( ImGearPDFSmoothFlags )ImGearFileFormats.Filters.Get( m_pdfPage.PDFDoc.Format ).Parameters.GetByName( "SmoothFlags" ).Value;
       ImGearArrayRef imgref;
 
-      if( ( object )dib is RowPackedDib )
+      if( ( object )dib is RunLengthDib )
       {
         // Same scratch-buffer scheme as DibToPdf: row-packed DIBs are rendered into a flat buffer
         // and unpacked afterwards.
@@ -1041,18 +1041,18 @@ namespace ImageGear.Formats.PDF
       m_pdfPage.RenderTileToMemory( flags, ( uint )dib.BitDepth, region,
           ( byte[] )imgref.Content, imgref.Content.Length, resx, resy );
 
-      if( ( object )dib is RowPackedDib )
+      if( ( object )dib is RunLengthDib )
       {
-        RowPackedDib dib8 = ( RowPackedDib )( object )dib;
+        RunLengthDib dib8 = ( RunLengthDib )( object )dib;
         int stride = DibLineLength( dib8.Width, dib8.BitDepth );
         byte[] srcLine = new byte[stride];
-        int[] tmpLine = ScanlineConverter.b( dib8.Width );
+        int[] tmpLine = PixelStorage.CreateRowBuffer( dib8.Width );
 
         for( int i = 0; i < dib8.Height; i++ )
         {
           Array.Copy( ( byte[] )imgref.Content, i * stride, srcLine, 0, stride );
-          ScanlineConverter.a( srcLine, 0, tmpLine, dib8.Width );
-          dib8.a[i] = ScanlineConverter.b( tmpLine );
+          PixelStorage.a( srcLine, 0, tmpLine, dib8.Width );
+          dib8.RowRuns[i] = PixelStorage.PackRow( tmpLine );
         }
       }
     }// Rasterization
@@ -1193,7 +1193,7 @@ namespace ImageGear.Formats.PDF
       }
       catch( Exception ex )
       {
-        this.a( ex );
+        this.OnGearException(ex);
       }
     }
 
@@ -1219,7 +1219,7 @@ namespace ImageGear.Formats.PDF
       }
       catch( Exception ex )
       {
-        this.a( ex );
+        this.OnGearException(ex);
       }
     }
 
@@ -1266,7 +1266,7 @@ namespace ImageGear.Formats.PDF
       }
       catch( Exception ex )
       {
-        this.a( ex );
+        this.OnGearException(ex);
       }
       return count;
     }
@@ -1289,7 +1289,7 @@ namespace ImageGear.Formats.PDF
       }
       catch( Exception ex )
       {
-        this.a( ex );
+        this.OnGearException(ex);
       }
     }
 
@@ -1326,7 +1326,7 @@ namespace ImageGear.Formats.PDF
       }
       catch( Exception ex )
       {
-        this.a( ex );
+        this.OnGearException(ex);
       }
 
       return word;
@@ -1359,7 +1359,7 @@ namespace ImageGear.Formats.PDF
       }
       catch( Exception ex )
       {
-        this.a( ex );
+        this.OnGearException(ex);
       }
     }
 

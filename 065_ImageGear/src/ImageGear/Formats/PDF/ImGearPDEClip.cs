@@ -83,7 +83,7 @@ namespace ImageGear.Formats.PDF
       clip.Dispose();      
       // The managed bool is converted to the native ushort result that controls whether
       // enumeration continues.
-      return ImGearPDF.a(returnValue);
+      return ImGearPDF.BoolToUShort(returnValue);
     }
 #endregion
 #region public properties

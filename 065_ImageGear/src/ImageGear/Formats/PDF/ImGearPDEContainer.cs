@@ -63,7 +63,7 @@ namespace ImageGear.Formats.PDF
           // container's dictionary parm is set to zero to get the value of isInline.
           ImGearPDFBasDict dict = new ImGearPDFBasDict(System.IntPtr.Zero);
           // The ref passes the wrapper's field directly so the native side can fill it in place.
-          ContainerGetDict(nativeObject, ref dict.nativeObject, ref isInline);
+          ContainerGetDict(nativeObject, ref dict.m_handle, ref isInline);
           // Disposes the temporary wrapper right away, because only isInline is needed here.
           dict.Dispose();
         }
@@ -99,7 +99,7 @@ namespace ImageGear.Formats.PDF
       {
         // A null tag or dictionary throws before the native call.
         nativeObject = ContainerCreate(tag.nativeObject, dictionary.nativeObject, 
-          ImGearPDF.a(isInline));
+          ImGearPDF.BoolToUShort(isInline));
       }
       catch (Exception exception)
       {
@@ -121,7 +121,7 @@ namespace ImageGear.Formats.PDF
         // Same as the other constructor, but first converts the dictionary to its underlying
         // object.
         nativeObject = ContainerCreate(tag.nativeObject, dictionary.GetBasObj().nativeObject, 
-          ImGearPDF.a(isInline));
+          ImGearPDF.BoolToUShort(isInline));
       }
       catch (Exception exception)
       {
@@ -143,7 +143,7 @@ namespace ImageGear.Formats.PDF
       {
         bool isInline = false;
         // The inline flag is read but thrown away; use IsDictionaryInline to get it.
-        ContainerGetDict(nativeObject, ref returnValue.nativeObject, ref isInline);
+        ContainerGetDict(nativeObject, ref returnValue.m_handle, ref isInline);
       }
       catch (Exception exception)
       {

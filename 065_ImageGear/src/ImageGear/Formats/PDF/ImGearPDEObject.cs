@@ -3,6 +3,7 @@ using System.Runtime.InteropServices;
 
 namespace ImageGear.Formats.PDF
 {
+#if PDE_TYPE_REPEAT // repeats ImGearPDF.cs's ImGearPDEType, which is built
   /// <summary>
   /// Values map by position to the integers the native CPDEObject_GetType returns. Inserting or
   /// reordering members changes every mapping after that point. UNKNOWN must stay first so that 0
@@ -26,6 +27,7 @@ namespace ImageGear.Formats.PDF
     XGROUP,
     XOBJECT
   };
+#endif
 
   /// <summary>
   /// The ImGearPDEObject class is the base class for the ImGearPDEElement

@@ -54,7 +54,7 @@ namespace ImageGear.Formats.PDF
           // place's dictionary parm is set to zero to get the value of isInline
           ImGearPDFBasDict dict = new ImGearPDFBasDict(System.IntPtr.Zero);
           // The native side fills the wrapper's field through ref.
-          PlaceGetDict(nativeObject, ref dict.nativeObject, ref isInline);
+          PlaceGetDict(nativeObject, ref dict.m_handle, ref isInline);
           // Disposes the temporary wrapper right away, because only the flag is kept.
           dict.Dispose();
         }
@@ -90,7 +90,7 @@ namespace ImageGear.Formats.PDF
       {
         // Null arguments throw before the native call.
         nativeObject = PlaceCreate(tag.nativeObject, dictionary.nativeObject, 
-          ImGearPDF.a(isInline));
+          ImGearPDF.BoolToUShort(isInline));
       }
       catch (Exception exception)
       {
@@ -111,7 +111,7 @@ namespace ImageGear.Formats.PDF
       {
         bool isInline = false;
         // The inline flag is discarded here.
-        PlaceGetDict(nativeObject, ref returnValue.nativeObject, ref isInline);
+        PlaceGetDict(nativeObject, ref returnValue.m_handle, ref isInline);
       }
       catch (Exception exception)
       {

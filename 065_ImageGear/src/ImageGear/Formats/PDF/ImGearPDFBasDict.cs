@@ -49,7 +49,7 @@ namespace ImageGear.Formats.PDF
 			// default value if control returns here.
 			try
 			{
-				this.igBaseObject = CCosDict_Create(document.igBaseObject, ImGearPDF.ParseBool(isIndirect), length);
+				this.igBaseObject = CCosDict_Create(document.igBaseObject, ImGearPDF.BoolToUShort(isIndirect), length);
 			}
 			catch (Exception ex)
 			{
@@ -68,7 +68,7 @@ namespace ImageGear.Formats.PDF
 		{
 			try
 			{
-				igBaseObject = CCosDict_Create(document.PDFDoc.igBaseObject, ImGearPDF.ParseBool(isIndirect), length);
+				igBaseObject = CCosDict_Create(document.PDFDoc.igBaseObject, ImGearPDF.BoolToUShort(isIndirect), length);
 			}
 			catch (Exception ex)
 			{
@@ -103,7 +103,7 @@ namespace ImageGear.Formats.PDF
 		{
 			try
 			{
-				CCosDict_PutInt(igBaseObject, key.igBaseObject, ImGearPDF.ParseBool(isIndirect), value);
+				CCosDict_PutInt(igBaseObject, key.igBaseObject, ImGearPDF.BoolToUShort(isIndirect), value);
 			}
 			catch (Exception ex)
 			{
@@ -120,7 +120,7 @@ namespace ImageGear.Formats.PDF
 		{
 			try
 			{
-				CCosDict_PutFixed(igBaseObject, key.igBaseObject, ImGearPDF.ParseBool(isIndirect), value);
+				CCosDict_PutFixed(igBaseObject, key.igBaseObject, ImGearPDF.BoolToUShort(isIndirect), value);
 			}
 			catch (Exception ex)
 			{
@@ -137,7 +137,7 @@ namespace ImageGear.Formats.PDF
 		{
 			try
 			{
-				CCosDict_PutBool(igBaseObject, key.igBaseObject, ImGearPDF.ParseBool(isIndirect), ImGearPDF.ParseBool(value));
+				CCosDict_PutBool(igBaseObject, key.igBaseObject, ImGearPDF.BoolToUShort(isIndirect), ImGearPDF.BoolToUShort(value));
 			}
 			catch (Exception ex)
 			{
@@ -154,7 +154,7 @@ namespace ImageGear.Formats.PDF
 		{
 			try
 			{
-				CCosDict_PutName(igBaseObject, key.igBaseObject, ImGearPDF.ParseBool(isIndirect), name.igBaseObject);
+				CCosDict_PutName(igBaseObject, key.igBaseObject, ImGearPDF.BoolToUShort(isIndirect), name.igBaseObject);
 			}
 			catch (Exception ex)
 			{

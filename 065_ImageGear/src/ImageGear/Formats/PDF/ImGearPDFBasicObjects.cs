@@ -154,7 +154,7 @@ namespace ImageGear.Formats.PDF
             try
             {
                 // Bool2Unit converts both flags to the UInt16 form the native signature expects.
-                m_handle = CCosBool_Create(document.PDFDoc.m_handle, ImGearPDF.Bool2Unit(isIndirect), ImGearPDF.Bool2Unit(value));
+                m_handle = CCosBool_Create(document.PDFDoc.m_handle, ImGearPDF.BoolToUShort(isIndirect), ImGearPDF.BoolToUShort(value));
             }
             catch (Exception e)
             {
@@ -224,7 +224,7 @@ namespace ImageGear.Formats.PDF
             try
             {
                 // isIndirect uses the UInt16 form, while value is passed unchanged as Int32.
-                m_handle = CCosInt_Create(document.PDFDoc.m_handle, ImGearPDF.Bool2Unit(isIndirect), value);
+                m_handle = CCosInt_Create(document.PDFDoc.m_handle, ImGearPDF.BoolToUShort(isIndirect), value);
             }
             catch (Exception e)
             {
@@ -294,7 +294,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                m_handle = CCosFixed_Create(owner.m_handle, ImGearPDF.Bool2Unit(isIndirect), value);
+                m_handle = CCosFixed_Create(owner.m_handle, ImGearPDF.BoolToUShort(isIndirect), value);
             }
             catch (Exception e)
             {
@@ -313,7 +313,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                m_handle = CCosFixed_Create(document.PDFDoc.m_handle, ImGearPDF.Bool2Unit(isIndirect), value);
+                m_handle = CCosFixed_Create(document.PDFDoc.m_handle, ImGearPDF.BoolToUShort(isIndirect), value);
             }
             catch (Exception e)
             {
@@ -384,7 +384,7 @@ namespace ImageGear.Formats.PDF
             {
                 // The length passed is value.Length in UTF-16 characters, while the string is
                 // marshalled as ANSI. A null value throws before the native call.
-                m_handle = CCosString_Create(owner.m_handle, ImGearPDF.Bool2Unit(isIndirect), value, value.Length);
+                m_handle = CCosString_Create(owner.m_handle, ImGearPDF.BoolToUShort(isIndirect), value, value.Length);
             }
             catch (Exception e)
             {
@@ -403,7 +403,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                m_handle = CCosString_Create(document.PDFDoc.m_handle, ImGearPDF.Bool2Unit(isIndirect), value, value.Length);
+                m_handle = CCosString_Create(document.PDFDoc.m_handle, ImGearPDF.BoolToUShort(isIndirect), value, value.Length);
             }
             catch (Exception e)
             {
@@ -564,7 +564,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                m_handle = CCosName_Create(owner.m_handle, ImGearPDF.Bool2Unit(isIndirect), name.m_handle);
+                m_handle = CCosName_Create(owner.m_handle, ImGearPDF.BoolToUShort(isIndirect), name.m_handle);
             }
             catch (Exception e)
             {
@@ -583,7 +583,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                m_handle = CCosName_Create(document.PDFDoc.m_handle, ImGearPDF.Bool2Unit(isIndirect), name.m_handle);
+                m_handle = CCosName_Create(document.PDFDoc.m_handle, ImGearPDF.BoolToUShort(isIndirect), name.m_handle);
             }
             catch (Exception e)
             {
@@ -650,7 +650,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                m_handle = CCosArray_Create(owner.m_handle, ImGearPDF.Bool2Unit(isIndirect), length);
+                m_handle = CCosArray_Create(owner.m_handle, ImGearPDF.BoolToUShort(isIndirect), length);
             }
             catch (Exception e)
             {
@@ -669,7 +669,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                m_handle = CCosArray_Create(document.PDFDoc.m_handle, ImGearPDF.Bool2Unit(isIndirect), length);
+                m_handle = CCosArray_Create(document.PDFDoc.m_handle, ImGearPDF.BoolToUShort(isIndirect), length);
             }
             catch (Exception e)
             {
@@ -709,7 +709,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                CCosArray_PutInt(m_handle, index, ImGearPDF.Bool2Unit(isIndirect), value);
+                CCosArray_PutInt(m_handle, index, ImGearPDF.BoolToUShort(isIndirect), value);
             }
             catch (Exception e)
             {
@@ -727,7 +727,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                CCosArray_PutFixed(m_handle, index, ImGearPDF.Bool2Unit(isIndirect), value);
+                CCosArray_PutFixed(m_handle, index, ImGearPDF.BoolToUShort(isIndirect), value);
             }
             catch (Exception e)
             {
@@ -745,7 +745,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                CCosArray_PutBool(m_handle, index, ImGearPDF.Bool2Unit(isIndirect), ImGearPDF.Bool2Unit(value));
+                CCosArray_PutBool(m_handle, index, ImGearPDF.BoolToUShort(isIndirect), ImGearPDF.BoolToUShort(value));
             }
             catch (Exception e)
             {
@@ -763,7 +763,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                CCosArray_PutName(m_handle, index, ImGearPDF.Bool2Unit(isIndirect), name.m_handle);
+                CCosArray_PutName(m_handle, index, ImGearPDF.BoolToUShort(isIndirect), name.m_handle);
             }
             catch (Exception e)
             {

@@ -132,7 +132,7 @@ public sealed class ImGearPDFSysFont : ImGearPDEObject
 				// does not write the registry, the atom stays null rather than zero.
 				atom = new ImGearPDFAtom();
 				CPDFSysFont_GetCIDSystemInfo(this.NativeObject, 
-											 ref atom.NativeObject, 
+											 ref atom.m_handle, 
 											 IntPtr.Zero, 
 											 IntPtr.Zero);
 				}
@@ -157,7 +157,7 @@ public sealed class ImGearPDFSysFont : ImGearPDEObject
 				atom = new ImGearPDFAtom();
 				CPDFSysFont_GetCIDSystemInfo(this.NativeObject, 
 											 IntPtr.Zero, 
-											 ref atom.NativeObject, 
+											 ref atom.m_handle, 
 											 IntPtr.Zero);
 				}
 			catch (Exception e)
@@ -217,7 +217,7 @@ public sealed class ImGearPDFSysFont : ImGearPDEObject
 		// No null check: Enumerate must be given a non-null callback, otherwise this throws inside
 		// the native callback.
 		result = userFontEnumerationCallback(systemFont, userDefinedUserData);
-		return ImGearPDF.CPDFBoolean(result);
+		return ImGearPDF.BoolToUShort(result);
 		}
 	
 	/// <summary>

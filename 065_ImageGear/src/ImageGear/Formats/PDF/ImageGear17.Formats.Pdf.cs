@@ -63,7 +63,7 @@ namespace ImageGear.Formats.PDF
         {
           // The managed bool is converted to the PDF boolean form the native setter takes as a
           // ushort. The getter, by contrast, returns a marshalled bool directly.
-          CPDEXGroup_SetIsolated (az, ImGearPDF.PDFBool (value));
+          CPDEXGroup_SetIsolated (az, ImGearPDF.BoolToUShort(value));
         }
         catch (Exception e)
         {
@@ -119,7 +119,7 @@ namespace ImageGear.Formats.PDF
         {
           // This uses the same bool-to-PDF-boolean conversion as Isolated, because the native
           // setter takes a ushort.
-          CPDEXGroup_SetKnockout (az, ImGearPDF.PDFBool (value));
+          CPDEXGroup_SetKnockout (az, ImGearPDF.BoolToUShort(value));
         }
         catch (Exception e)
         {
