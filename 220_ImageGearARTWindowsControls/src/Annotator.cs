@@ -22,7 +22,7 @@ namespace ImageGear.ART.Windows.Controls
             // A null view is rejected before any field is set, so the processor and the event
             // wiring below are only built for a real view.
             if (pageView == null)
-                ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorPointerIsNull, "PageView control should not be null.");
+                ImGearException.ThrowError(ImGearErrorCodes.NULL_POINTER, "PageView control should not be null.");
 
             this._pageView = pageView;
             // Edit processing is set up directly rather than through the Mode setter, so

@@ -48,7 +48,7 @@ namespace ImageGear.ART.Windows.Controls
             }
 
             _page.ConvertCoordinates(_annotator.PageView as IImGearScrollableView,
-                _annotator.PageView.Display, ImGearCoordConvModes.DISPLAY_TO_IMAGE,
+                _annotator.PageView.Display, ImGearCoordConvModes.DEVICE_TO_IMAGE,
                 l_points);
 
             return l_points;
@@ -66,7 +66,7 @@ namespace ImageGear.ART.Windows.Controls
 		private const int _opacity = 127;
 		private const string _fontName = "Arial";
 		private const float _fontSize = 11.25f;
-		private const ImGearARTFontStyles _fontStyle = ImGearARTFontStyles.ImGearARTFontStyleNone;
+		private const ImGearARTFontStyles _fontStyle = ImGearARTFontStyles.Regular;
 
 		private WpfCreator _creator;
         private ImGearARTMarkType _markType;
@@ -79,22 +79,22 @@ namespace ImageGear.ART.Windows.Controls
 
         public bool IsPolymark
         {
-            get { return _markType == ImGearARTMarkType.ImGearARTPolygon || _markType == ImGearARTMarkType.ImGearARTPolyline; }
+            get { return _markType == ImGearARTMarkType.POLYGON || _markType == ImGearARTMarkType.POLYLINE; }
         }
 
         public bool IsFreeLine
         {
-            get { return _markType == ImGearARTMarkType.ImGearARTFreehandLine; }
+            get { return _markType == ImGearARTMarkType.FREEHAND_LINE; }
         }
 
         public bool IsProtractor
         {
-            get { return _markType == ImGearARTMarkType.ImGearARTProtractor; }
+            get { return _markType == ImGearARTMarkType.PROTRACTOR; }
         }
 
         public bool IsImage
         {
-            get { return _markType == ImGearARTMarkType.ImGearARTImage; }
+            get { return _markType == ImGearARTMarkType.IMAGE; }
         }
 
         public CreateAction(Annotator annotator, ImGearARTPage page, ImGearARTMarkType markType)
@@ -134,61 +134,61 @@ namespace ImageGear.ART.Windows.Controls
 
             switch (_markType)
             {
-                case ImGearARTMarkType.ImGearARTText:
+                case ImGearARTMarkType.TEXT:
                     {
                         l_fillColor = new ImGearRGBQuad(255, 255, 0);
                         l_lineColor = new ImGearRGBQuad(0, 0, 0);
                         l_textColor = new ImGearRGBQuad(0, 0, 0);
-                        l_mark = new ImGearARTText(l_rect, string.Empty, l_textColor, ImGearARTTextType.ImGearARTTextTypeANSI,
-                            -1, l_fillColor, new ImGearARTBorder(l_lineColor, 1, ImGearARTPenStyle.ImGearARTPenStyleSolid),
+                        l_mark = new ImGearARTText(l_rect, string.Empty, l_textColor, ImGearARTTextType.DIRECT_TEXT,
+                            -1, l_fillColor, new ImGearARTBorder(l_lineColor, 1, ImGearARTPenStyle.SOLID),
                             false, _opacity, _fontName, _fontSize, _fontStyle, (ImGearARTPin)null, (ImGearARTCallout)null);
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTRectangle:
+                case ImGearARTMarkType.RECTANGLE:
                     {
                         l_fillColor = new ImGearRGBQuad(255, 0, 0);
                         l_lineColor = new ImGearRGBQuad(0, 0, 0);
-                        l_mark = new ImGearARTRectangle(l_rect, l_fillColor, l_lineColor, ImGearARTPenStyle.ImGearARTPenStyleSolid, 1, _opacity);
+                        l_mark = new ImGearARTRectangle(l_rect, l_fillColor, l_lineColor, ImGearARTPenStyle.SOLID, 1, _opacity);
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTEllipse:
+                case ImGearARTMarkType.ELLIPSE:
                     {
                         l_fillColor = new ImGearRGBQuad(255, 255, 0);
                         l_lineColor = new ImGearRGBQuad(0, 0, 0);
-                        l_mark = new ImGearARTEllipse(l_rect, l_fillColor, l_lineColor, ImGearARTPenStyle.ImGearARTPenStyleSolid, 1, _opacity);
+                        l_mark = new ImGearARTEllipse(l_rect, l_fillColor, l_lineColor, ImGearARTPenStyle.SOLID, 1, _opacity);
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTPolygon:
+                case ImGearARTMarkType.POLYGON:
                     {
                         l_fillColor = new ImGearRGBQuad(0, 0, 255);
                         l_lineColor = new ImGearRGBQuad(0, 0, 0);
-                        l_mark = new ImGearARTPolygon(l_points, l_fillColor, l_lineColor, ImGearARTPenStyle.ImGearARTPenStyleSolid, 1, _opacity);
+                        l_mark = new ImGearARTPolygon(l_points, l_fillColor, l_lineColor, ImGearARTPenStyle.SOLID, 1, _opacity);
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTImage:
+                case ImGearARTMarkType.IMAGE:
                     {
                         l_mark = new ImGearARTImage(l_rect);
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTLine:
+                case ImGearARTMarkType.LINE:
                     {
                         l_lineColor = new ImGearRGBQuad(255, 0, 255);
-                        l_mark = new ImGearARTLine(l_points[0], l_points[1], l_lineColor, ImGearARTPenStyle.ImGearARTPenStyleSolid, 1, _opacity);
+                        l_mark = new ImGearARTLine(l_points[0], l_points[1], l_lineColor, ImGearARTPenStyle.SOLID, 1, _opacity);
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTPolyline:
+                case ImGearARTMarkType.POLYLINE:
                     {
                         l_lineColor = new ImGearRGBQuad(0, 255, 0);
-                        l_mark = new ImGearARTPolyline(l_points, l_lineColor, ImGearARTPenStyle.ImGearARTPenStyleSolid, 1, _opacity, false);
+                        l_mark = new ImGearARTPolyline(l_points, l_lineColor, ImGearARTPenStyle.SOLID, 1, _opacity, false);
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTFreehandLine:
+                case ImGearARTMarkType.FREEHAND_LINE:
                     {
                         l_lineColor = new ImGearRGBQuad(0, 255, 255);
-                        l_mark = new ImGearARTPolyline(l_points, l_lineColor, ImGearARTPenStyle.ImGearARTPenStyleSolid, 1, _opacity, false);
+                        l_mark = new ImGearARTPolyline(l_points, l_lineColor, ImGearARTPenStyle.SOLID, 1, _opacity, false);
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTRuler:
+                case ImGearARTMarkType.RULER:
                     {
                         l_lineColor = new ImGearRGBQuad(255, 255, 0);
 
@@ -210,10 +210,10 @@ namespace ImageGear.ART.Windows.Controls
                             l_imageResolution.XNumerator = 300;
                             l_imageResolution.YNumerator = 300;
                             l_imageResolution.XDenominator = l_imageResolution.YDenominator = 1;
-                            l_imageResolution.Units = ImGearResolutionUnits.RESUNIT_DEVICE;
+                            l_imageResolution.Units = ImGearResolutionUnits.NO_ABS;
                         }
 
-                        if (ImGearResolutionUnits.RESUNIT_METRIC == l_imageResolution.Units)
+                        if (ImGearResolutionUnits.CENTIMETERS == l_imageResolution.Units)
                         {
                             l_imageResolution.XNumerator = (int)((double)300000000 * ((double)l_imageResolution.XNumerator / (double)l_imageResolution.XDenominator) / ((double)l_imageResolution.YNumerator / (double)l_imageResolution.YDenominator));
                             l_imageResolution.XDenominator = 1000000;
@@ -221,13 +221,13 @@ namespace ImageGear.ART.Windows.Controls
                             l_imageResolution.YNumerator = 300000000;
                             l_imageResolution.YDenominator = 1000000;
 
-                            l_imageResolution.Units = ImGearResolutionUnits.RESUNIT_DEVICE;
+                            l_imageResolution.Units = ImGearResolutionUnits.NO_ABS;
                         }
 
                         l_mark = new ImGearARTRuler(l_points[0], l_points[1], l_lineColor, l_imageResolution);
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTProtractor:
+                case ImGearARTMarkType.PROTRACTOR:
                     {
                         l_lineColor = new ImGearRGBQuad(255, 0, 0);
                         if (l_points.Length > 2)
@@ -243,11 +243,11 @@ namespace ImageGear.ART.Windows.Controls
                 _annotator.HandlePreCreateMarkEvent(l_preArgs);
                 if (!l_preArgs.Cancel)
                 {
-                    l_mark = _page.MarkGet(_page.AddMark(l_mark, ImGearARTCoordinatesType.PIXELS));
+                    l_mark = _page.MarkGet(_page.AddMark(l_mark, ImGearARTCoordinatesType.IMAGE_COORD));
 
                     _page.MarkSelect(l_mark, true);
 
-                    if (_markType == ImGearARTMarkType.ImGearARTImage)
+                    if (_markType == ImGearARTMarkType.IMAGE)
                     {
                         OpenFileDialog l_openFiledlg = new OpenFileDialog();
                         l_openFiledlg.Filter = "All Files (*.*)|*.*";

@@ -98,7 +98,7 @@ namespace ImageGear.ART.Windows.Controls
 
             //mapping from physical coordinate to display coordinate (POINT)
             page.ConvertCoordinates(_pageView, (ImGearPageDisplay)_pageView.Display,
-                    ImGearCoordConvModes.PhysicalToDisplayPOINT,
+                    ImGearCoordConvModes.IMAGE_TO_DEVICE,
                     points);
 
             // The box is built around the converted point, so it stays 4 display units wide at any
@@ -145,7 +145,7 @@ namespace ImageGear.ART.Windows.Controls
         {
             ImGearOrientation o1 = ImGearOrientation.Combine(page.Orientation, ((ImGearPageDisplay)_pageView.Display).Orientation);
             // Stays None when the view has no page, so only the first two orientations count.
-            IImGearOrientation oDef = new ImGearOrientation(ImGearOrientationModes.None);
+            IImGearOrientation oDef = new ImGearOrientation(ImGearOrientationModes.TOP_LEFT);
 
             if (_pageView.Page != null)
                 oDef = _pageView.Page.Orientation;
@@ -210,7 +210,7 @@ namespace ImageGear.ART.Windows.Controls
 
             //mapping from physical coordinate to display coordinate (POINT)
             page.ConvertCoordinates(_pageView, (ImGearPageDisplay)_pageView.Display,
-                    ImGearCoordConvModes.PhysicalToDisplayPOINT,
+                    ImGearCoordConvModes.IMAGE_TO_DEVICE,
                     points);
 
             // Sorting after conversion puts the regions in a fixed index order however the page is
@@ -232,29 +232,29 @@ namespace ImageGear.ART.Windows.Controls
 
                 switch (o)
                 {
-                    case ImGearOrientationModes.None:
+                    case ImGearOrientationModes.TOP_LEFT:
                         _resizeType = ResizeType.NW;
                         break;
-                    case ImGearOrientationModes.Rotate90:
+                    case ImGearOrientationModes.RIGHT_TOP:
                         _resizeType = ResizeType.SW;
                         break;
-                    case ImGearOrientationModes.Rotate180:
+                    case ImGearOrientationModes.BOTTOM_RIGHT:
                         _resizeType = ResizeType.SE;
                         break;
-                    case ImGearOrientationModes.FlipHRotate90:
+                    case ImGearOrientationModes.LEFT_TOP:
                         _resizeType = ResizeType.NE;
                         break;
 
-                    case ImGearOrientationModes.FlipH:
+                    case ImGearOrientationModes.TOP_RIGHT:
                         _resizeType = ResizeType.NW;
                         break;
-                    case ImGearOrientationModes.FlipHRotate270:
+                    case ImGearOrientationModes.RIGHT_BOTTOM:
                         _resizeType = ResizeType.SE;
                         break;
-                    case ImGearOrientationModes.FlipV:
+                    case ImGearOrientationModes.BOTTOM_LEFT:
                         _resizeType = ResizeType.NE;
                         break;
-                    case ImGearOrientationModes.Rotate270:
+                    case ImGearOrientationModes.LEFT_BOTTOM:
                         _resizeType = ResizeType.SW;
                         break;
                 }
@@ -277,28 +277,28 @@ namespace ImageGear.ART.Windows.Controls
 
                 switch (o)
                 {
-                    case ImGearOrientationModes.None:
+                    case ImGearOrientationModes.TOP_LEFT:
                         _resizeType = ResizeType.SE;
                         break;
-                    case ImGearOrientationModes.Rotate90:
+                    case ImGearOrientationModes.RIGHT_TOP:
                         _resizeType = ResizeType.NE;
                         break;
-                    case ImGearOrientationModes.Rotate180:
+                    case ImGearOrientationModes.BOTTOM_RIGHT:
                         _resizeType = ResizeType.NW;
                         break;
-                    case ImGearOrientationModes.FlipHRotate90:
+                    case ImGearOrientationModes.LEFT_TOP:
                         _resizeType = ResizeType.SW;
                         break;
-                    case ImGearOrientationModes.FlipH:
+                    case ImGearOrientationModes.TOP_RIGHT:
                         _resizeType = ResizeType.SE;
                         break;
-                    case ImGearOrientationModes.FlipHRotate270:
+                    case ImGearOrientationModes.RIGHT_BOTTOM:
                         _resizeType = ResizeType.NW;
                         break;
-                    case ImGearOrientationModes.FlipV:
+                    case ImGearOrientationModes.BOTTOM_LEFT:
                         _resizeType = ResizeType.SW;
                         break;
-                    case ImGearOrientationModes.Rotate270:
+                    case ImGearOrientationModes.LEFT_BOTTOM:
                         _resizeType = ResizeType.NE;
                         break;
                 }
@@ -320,28 +320,28 @@ namespace ImageGear.ART.Windows.Controls
 
                 switch (o)
                 {
-                    case ImGearOrientationModes.None:
+                    case ImGearOrientationModes.TOP_LEFT:
                         _resizeType = ResizeType.SW;
                         break;
-                    case ImGearOrientationModes.Rotate90:
+                    case ImGearOrientationModes.RIGHT_TOP:
                         _resizeType = ResizeType.SE;
                         break;
-                    case ImGearOrientationModes.Rotate180:
+                    case ImGearOrientationModes.BOTTOM_RIGHT:
                         _resizeType = ResizeType.NE;
                         break;
-                    case ImGearOrientationModes.FlipHRotate90:
+                    case ImGearOrientationModes.LEFT_TOP:
                         _resizeType = ResizeType.NW;
                         break;
-                    case ImGearOrientationModes.FlipH:
+                    case ImGearOrientationModes.TOP_RIGHT:
                         _resizeType = ResizeType.NE;
                         break;
-                    case ImGearOrientationModes.FlipHRotate270:
+                    case ImGearOrientationModes.RIGHT_BOTTOM:
                         _resizeType = ResizeType.SW;
                         break;
-                    case ImGearOrientationModes.FlipV:
+                    case ImGearOrientationModes.BOTTOM_LEFT:
                         _resizeType = ResizeType.SE;
                         break;
-                    case ImGearOrientationModes.Rotate270:
+                    case ImGearOrientationModes.LEFT_BOTTOM:
                         _resizeType = ResizeType.NW;
                         break;
                 }
@@ -364,28 +364,28 @@ namespace ImageGear.ART.Windows.Controls
 
                 switch (o)
                 {
-                    case ImGearOrientationModes.None:
+                    case ImGearOrientationModes.TOP_LEFT:
                         _resizeType = ResizeType.NE;
                         break;
-                    case ImGearOrientationModes.Rotate90:
+                    case ImGearOrientationModes.RIGHT_TOP:
                         _resizeType = ResizeType.NW;
                         break;
-                    case ImGearOrientationModes.Rotate180:
+                    case ImGearOrientationModes.BOTTOM_RIGHT:
                         _resizeType = ResizeType.SW;
                         break;
-                    case ImGearOrientationModes.FlipHRotate90:
+                    case ImGearOrientationModes.LEFT_TOP:
                         _resizeType = ResizeType.SE;
                         break;
-                    case ImGearOrientationModes.FlipH:
+                    case ImGearOrientationModes.TOP_RIGHT:
                         _resizeType = ResizeType.SW;
                         break;
-                    case ImGearOrientationModes.FlipHRotate270:
+                    case ImGearOrientationModes.RIGHT_BOTTOM:
                         _resizeType = ResizeType.NE;
                         break;
-                    case ImGearOrientationModes.FlipV:
+                    case ImGearOrientationModes.BOTTOM_LEFT:
                         _resizeType = ResizeType.NW;
                         break;
-                    case ImGearOrientationModes.Rotate270:
+                    case ImGearOrientationModes.LEFT_BOTTOM:
                         _resizeType = ResizeType.SE;
                         break;
                 }
@@ -402,29 +402,29 @@ namespace ImageGear.ART.Windows.Controls
 
                 switch (o)
                 {
-                    case ImGearOrientationModes.None:
+                    case ImGearOrientationModes.TOP_LEFT:
                         _resizeType = ResizeType.W;
                         break;
-                    case ImGearOrientationModes.Rotate90:
+                    case ImGearOrientationModes.RIGHT_TOP:
                         _resizeType = ResizeType.S;
                         break;
-                    case ImGearOrientationModes.Rotate180:
+                    case ImGearOrientationModes.BOTTOM_RIGHT:
                         _resizeType = ResizeType.E;
                         break;
-                    case ImGearOrientationModes.FlipHRotate90:
+                    case ImGearOrientationModes.LEFT_TOP:
                         _resizeType = ResizeType.N;
                         break;
 
-                    case ImGearOrientationModes.FlipH:
+                    case ImGearOrientationModes.TOP_RIGHT:
                         _resizeType = ResizeType.N;
                         break;
-                    case ImGearOrientationModes.FlipHRotate270:
+                    case ImGearOrientationModes.RIGHT_BOTTOM:
                         _resizeType = ResizeType.S;
                         break;
-                    case ImGearOrientationModes.FlipV:
+                    case ImGearOrientationModes.BOTTOM_LEFT:
                         _resizeType = ResizeType.E;
                         break;
-                    case ImGearOrientationModes.Rotate270:
+                    case ImGearOrientationModes.LEFT_BOTTOM:
                         _resizeType = ResizeType.W;
                         break;
                 }
@@ -443,29 +443,29 @@ namespace ImageGear.ART.Windows.Controls
 
                 switch (o)
                 {
-                    case ImGearOrientationModes.None:
+                    case ImGearOrientationModes.TOP_LEFT:
                         _resizeType = ResizeType.E;
                         break;
-                    case ImGearOrientationModes.Rotate90:
+                    case ImGearOrientationModes.RIGHT_TOP:
                         _resizeType = ResizeType.N;
                         break;
-                    case ImGearOrientationModes.Rotate180:
+                    case ImGearOrientationModes.BOTTOM_RIGHT:
                         _resizeType = ResizeType.W;
                         break;
-                    case ImGearOrientationModes.FlipHRotate90:
+                    case ImGearOrientationModes.LEFT_TOP:
                         _resizeType = ResizeType.S;
                         break;
 
-                    case ImGearOrientationModes.FlipH:
+                    case ImGearOrientationModes.TOP_RIGHT:
                         _resizeType = ResizeType.S;
                         break;
-                    case ImGearOrientationModes.FlipHRotate270:
+                    case ImGearOrientationModes.RIGHT_BOTTOM:
                         _resizeType = ResizeType.N;
                         break;
-                    case ImGearOrientationModes.FlipV:
+                    case ImGearOrientationModes.BOTTOM_LEFT:
                         _resizeType = ResizeType.W;
                         break;
-                    case ImGearOrientationModes.Rotate270:
+                    case ImGearOrientationModes.LEFT_BOTTOM:
                         _resizeType = ResizeType.E;
                         break;
                 }
@@ -482,29 +482,29 @@ namespace ImageGear.ART.Windows.Controls
 
                 switch (o)
                 {
-                    case ImGearOrientationModes.None:
+                    case ImGearOrientationModes.TOP_LEFT:
                         _resizeType = ResizeType.N;
                         break;
-                    case ImGearOrientationModes.Rotate90:
+                    case ImGearOrientationModes.RIGHT_TOP:
                         _resizeType = ResizeType.W;
                         break;
-                    case ImGearOrientationModes.Rotate180:
+                    case ImGearOrientationModes.BOTTOM_RIGHT:
                         _resizeType = ResizeType.S;
                         break;
-                    case ImGearOrientationModes.FlipHRotate90:
+                    case ImGearOrientationModes.LEFT_TOP:
                         _resizeType = ResizeType.E;
                         break;
 
-                    case ImGearOrientationModes.FlipH:
+                    case ImGearOrientationModes.TOP_RIGHT:
                         _resizeType = ResizeType.W;
                         break;
-                    case ImGearOrientationModes.FlipHRotate270:
+                    case ImGearOrientationModes.RIGHT_BOTTOM:
                         _resizeType = ResizeType.E;
                         break;
-                    case ImGearOrientationModes.FlipV:
+                    case ImGearOrientationModes.BOTTOM_LEFT:
                         _resizeType = ResizeType.N;
                         break;
-                    case ImGearOrientationModes.Rotate270:
+                    case ImGearOrientationModes.LEFT_BOTTOM:
                         _resizeType = ResizeType.S;
                         break;
                 }
@@ -521,29 +521,29 @@ namespace ImageGear.ART.Windows.Controls
 
                 switch (o)
                 {
-                    case ImGearOrientationModes.None:
+                    case ImGearOrientationModes.TOP_LEFT:
                         _resizeType = ResizeType.S;
                         break;
-                    case ImGearOrientationModes.Rotate90:
+                    case ImGearOrientationModes.RIGHT_TOP:
                         _resizeType = ResizeType.E;
                         break;
-                    case ImGearOrientationModes.Rotate180:
+                    case ImGearOrientationModes.BOTTOM_RIGHT:
                         _resizeType = ResizeType.N;
                         break;
-                    case ImGearOrientationModes.FlipHRotate90:
+                    case ImGearOrientationModes.LEFT_TOP:
                         _resizeType = ResizeType.W;
                         break;
 
-                    case ImGearOrientationModes.FlipH:
+                    case ImGearOrientationModes.TOP_RIGHT:
                         _resizeType = ResizeType.E;
                         break;
-                    case ImGearOrientationModes.FlipHRotate270:
+                    case ImGearOrientationModes.RIGHT_BOTTOM:
                         _resizeType = ResizeType.W;
                         break;
-                    case ImGearOrientationModes.FlipV:
+                    case ImGearOrientationModes.BOTTOM_LEFT:
                         _resizeType = ResizeType.S;
                         break;
-                    case ImGearOrientationModes.Rotate270:
+                    case ImGearOrientationModes.LEFT_BOTTOM:
                         _resizeType = ResizeType.N;
                         break;
                 }

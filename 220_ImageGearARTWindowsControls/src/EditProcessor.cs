@@ -32,7 +32,7 @@ namespace ImageGear.ART.Windows.Controls
             // done.
             switch (Tool)
             {
-                case ImGearARTMarkType.Undefined:
+                case ImGearARTMarkType.SELECT:
                     int index = HitTest(x, y);
                     if (index < 0)
                     {
@@ -51,29 +51,29 @@ namespace ImageGear.ART.Windows.Controls
                             ImGearARTMark mark = Page.MarkGet(index);
                             switch (mark.Type)
                             {
-                                case ImGearARTMarkType.Line:
+                                case ImGearARTMarkType.LINE:
                                     ImGearARTLine line = (ImGearARTLine)mark;
                                     // Point IDs count the mark's points in order from zero.
                                     // ResizeAction later receives the ID taken from the cursor.
                                     if (_cursor.SetForPoint(Page, 0, line.StartPoint, x, y)) return;
                                     if (_cursor.SetForPoint(Page, 1, line.EndPoint, x, y)) return;
                                     break;
-                                case ImGearARTMarkType.Polyline:
+                                case ImGearARTMarkType.POLYLINE:
                                     ImGearARTPolyline polyline = (ImGearARTPolyline)mark;
                                     for (int i = 0; i < polyline.NumberOfPoints; i++)
                                         if (_cursor.SetForPoint(Page, i, polyline.GetPoint(i), x, y)) return;
                                     break;
-                                case ImGearARTMarkType.Polygon:
+                                case ImGearARTMarkType.POLYGON:
                                     ImGearARTPolygon polygon = (ImGearARTPolygon)mark;
                                     for (int i = 0; i < polygon.NumberOfPoints; i++)
                                         if (_cursor.SetForPoint(Page, i, polygon.GetPoint(i), x, y)) return;
                                     break;
-                                case ImGearARTMarkType.Ruler:
+                                case ImGearARTMarkType.RULER:
                                     ImGearARTRuler ruler = (ImGearARTRuler)mark;
                                     if (_cursor.SetForPoint(Page, 0, ruler.StartPoint, x, y)) return;
                                     if (_cursor.SetForPoint(Page, 1, ruler.EndPoint, x, y)) return;
                                     break;
-                                case ImGearARTMarkType.Protractor:
+                                case ImGearARTMarkType.PROTRACTOR:
                                     ImGearARTProtractor protractor = (ImGearARTProtractor)mark;
                                     if (_cursor.SetForPoint(Page, 0, protractor.StartPoint, x, y)) return;
                                     if (_cursor.SetForPoint(Page, 1, protractor.HeadPoint, x, y)) return;
@@ -82,7 +82,7 @@ namespace ImageGear.ART.Windows.Controls
                                 // For text, the bounds handles are tested first. The callout tip,
                                 // placed at the mark position plus the callout offset, is then
                                 // tested as point 0.
-                                case ImGearARTMarkType.Text:
+                                case ImGearARTMarkType.TEXT:
                                     _cursor.SetForBounds(Page, mark.Bounds, x, y);
                                     ImGearARTText text = (ImGearARTText)mark;
                                     if (text.Callout != null)
@@ -133,7 +133,7 @@ namespace ImageGear.ART.Windows.Controls
             int index = HitTest(x, y);
             // A double click on a text mark with no tool chosen starts in-place editing instead of
             // a move.
-            if (_mouseTracker.IsDoubleClick && Tool == ImGearARTMarkType.Undefined && index != -1)
+            if (_mouseTracker.IsDoubleClick && Tool == ImGearARTMarkType.SELECT && index != -1)
             {
                 ImGearARTMark mark = Page.MarkGet(index);
                 ImGearARTText text = mark as ImGearARTText;
@@ -151,7 +151,7 @@ namespace ImageGear.ART.Windows.Controls
             {
                 switch (Tool)
                 {
-                    case ImGearARTMarkType.Undefined:
+                    case ImGearARTMarkType.SELECT:
                         if (index != -1)
                         {
                             ImGearARTMark mark = Page.MarkGet(index);
@@ -297,7 +297,7 @@ namespace ImageGear.ART.Windows.Controls
                     CreateAction createAction = this.action as CreateAction;
                     // A free line stores every move as a point. Other actions keep only the
                     // tracked positions.
-                    if (createAction.MarkType == ImGearARTMarkType.Freeline)
+                    if (createAction.MarkType == ImGearARTMarkType.FREEHAND_LINE)
                         _mouseTracker.Append(x, y, false);
                 }
                 // Move actions reset the start each time, so every draw applies only the change
@@ -363,7 +363,7 @@ namespace ImageGear.ART.Windows.Controls
             _mouseTracker.Reset();
 
             if (Annotator.Settings.IsResetToolEnabled)
-                Tool = ImGearARTMarkType.Undefined;
+                Tool = ImGearARTMarkType.SELECT;
         }
 
         /// <summary>

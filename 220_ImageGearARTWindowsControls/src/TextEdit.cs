@@ -48,7 +48,7 @@ namespace ImageGear.ART.Windows.Controls
             pointsArray[1].X = Math.Max(rect.Left, rect.Right);
             pointsArray[0].Y = Math.Min(rect.Top, rect.Bottom);
             pointsArray[1].Y = Math.Max(rect.Top, rect.Bottom);
-            Page.ConvertCoordinates(View, (ImGearPageDisplay)View.Display, ImGearCoordConvModes.ImGearCoordConvModeMarkToDevice, pointsArray);
+            Page.ConvertCoordinates(View, (ImGearPageDisplay)View.Display, ImGearCoordConvModes.IMAGE_TO_DEVICE, pointsArray);
 
             // Mark-to-device conversion can reverse the order of the corners, so they are sorted
             // again in device space.
@@ -113,9 +113,9 @@ namespace ImageGear.ART.Windows.Controls
             this._box.FontSize = newFontSize;
             this._box.FontFamily = new FontFamily(Mark.FontName);
 
-            if ((Mark.FontStyleART & ImGearARTFontStyle.ImGearARTFontStyleBold) == ImGearARTFontStyle.ImGearARTFontStyleBold)
+            if ((Mark.FontStyleART & ImGearARTFontStyles.Bold) == ImGearARTFontStyles.Bold)
                 this._box.FontWeight = FontWeights.Bold;
-            if ((Mark.FontStyleART & ImGearARTFontStyle.ImGearARTFontStyleItalic) == ImGearARTFontStyle.ImGearARTFontStyleItalic)
+            if ((Mark.FontStyleART & ImGearARTFontStyles.Italic) == ImGearARTFontStyles.Italic)
                 this._box.FontStyle = FontStyles.Italic;
 
             this.popup.Closed += new EventHandler(popup_Closed);
@@ -165,7 +165,7 @@ namespace ImageGear.ART.Windows.Controls
         private void ToDevice(ImGearDoublePoint[] pt)
         {
             ((ImGearPageDisplay)this._pageView.Display).ConvertCoordinates((IImGearScrollableView)this._pageView,
-                ImGearCoordConvModes.ImGearCoordConvModeMarkToDevice, pt);
+                ImGearCoordConvModes.IMAGE_TO_DEVICE, pt);
         }
 
         private static float StandardDisplayDpi = 96.0f;
@@ -222,7 +222,7 @@ namespace ImageGear.ART.Windows.Controls
         internal static int GetYResolution(ImGearDIB dib)
         {
             ImGearResolution res = (ImGearResolution)dib.ImageResolution;
-            res.ConvertUnits(ImGearResolutionUnits.ImGearResolutionUnitsDotsPerInch);
+            res.ConvertUnits(ImGearResolutionUnits.INCHES);
             // Rounds to the nearest whole dpi. For example, 1199/4 = 299.75 gives 300.
             return (int)(((double)res.YNumerator / (double)res.YDenominator) + 0.5);
         }

@@ -40,57 +40,57 @@ namespace ImageGear.ART.Windows.Controls
 
         private void btnSelect_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTIllegal;
+            _button = ImGearARTMarkType.SELECT;
         }
 
         private void btnText_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTText;
+            _button = ImGearARTMarkType.TEXT;
         }
 
         private void btnLine_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTLine;
+            _button = ImGearARTMarkType.LINE;
         }
 
         private void btnProtractor_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTProtractor;
+            _button = ImGearARTMarkType.PROTRACTOR;
         }
 
         private void btnRuler_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTRuler;
+            _button = ImGearARTMarkType.RULER;
         }
 
         private void btnFreeline_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTFreehandLine;
+            _button = ImGearARTMarkType.FREEHAND_LINE;
         }
 
         private void btnRectangle_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTRectangle;
+            _button = ImGearARTMarkType.RECTANGLE;
         }
 
         private void btnEllipse_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTEllipse;
+            _button = ImGearARTMarkType.ELLIPSE;
         }
 
         private void btnPolygon_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTPolygon;
+            _button = ImGearARTMarkType.POLYGON;
         }
 
         private void btnPolyline_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTPolyline;
+            _button = ImGearARTMarkType.POLYLINE;
         }
 
         private void btnImage_Click(object sender, RoutedEventArgs e)
         {
-            _button = ImGearARTMarkType.ImGearARTImage;
+            _button = ImGearARTMarkType.IMAGE;
         }
    }
 #endif

@@ -21,25 +21,25 @@ namespace ImageGear.ART.Windows.Controls
 
             switch (markType)
             {
-                case ImGearARTMarkType.ImGearARTLine:
-                case ImGearARTMarkType.ImGearARTRuler:
+                case ImGearARTMarkType.LINE:
+                case ImGearARTMarkType.RULER:
                     {
                         _painter = drawLine;
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTFreehandLine:
-                case ImGearARTMarkType.ImGearARTPolyline:
-                case ImGearARTMarkType.ImGearARTProtractor:
+                case ImGearARTMarkType.FREEHAND_LINE:
+                case ImGearARTMarkType.POLYLINE:
+                case ImGearARTMarkType.PROTRACTOR:
                     {
                         _painter = drawPolyline;
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTEllipse:
+                case ImGearARTMarkType.ELLIPSE:
                     {
                         _painter = fillEllipse;
                         break;
                     }
-                case ImGearARTMarkType.ImGearARTPolygon:
+                case ImGearARTMarkType.POLYGON:
                     {
                         _painter = fillPolygon;
                         break;

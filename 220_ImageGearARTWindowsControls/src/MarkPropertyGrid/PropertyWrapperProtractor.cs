@@ -1,7 +1,6 @@
 using System;
 using ImageGear.Core;
 using ImageGear.Display;
-using ImageGear.Drawing;
 using ImageGear.Formats;
 using ImageGear.Processing;
 

@@ -251,17 +251,17 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
         {
             get
             {
-                return ((mark.FontStyleART & ImGearARTFontStyles.BOLD) == ImGearARTFontStyles.BOLD);
+                return ((mark.FontStyleART & ImGearARTFontStyles.Bold) == ImGearARTFontStyles.Bold);
             }
             set
             {
                 if (value)
                 {
-                    mark.FontStyleART |= ImGearARTFontStyles.BOLD;
+                    mark.FontStyleART |= ImGearARTFontStyles.Bold;
                 }
                 else
                 {
-                    mark.FontStyleART &= ~ImGearARTFontStyles.BOLD;
+                    mark.FontStyleART &= ~ImGearARTFontStyles.Bold;
                 }
                 OnPropertyChanged();
             }
@@ -273,17 +273,17 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
         {
             get
             {
-                return ((mark.FontStyleART & ImGearARTFontStyles.ITALIC) == ImGearARTFontStyles.ITALIC);
+                return ((mark.FontStyleART & ImGearARTFontStyles.Italic) == ImGearARTFontStyles.Italic);
             }
             set
             {
                 if (value)
                 {
-                    mark.FontStyleART |= ImGearARTFontStyles.ITALIC;
+                    mark.FontStyleART |= ImGearARTFontStyles.Italic;
                 }
                 else
                 {
-                    mark.FontStyleART &= ~ImGearARTFontStyles.ITALIC;
+                    mark.FontStyleART &= ~ImGearARTFontStyles.Italic;
                 }
                 OnPropertyChanged();
             }
@@ -295,17 +295,17 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
         {
             get
             {
-                return ((mark.FontStyleART & ImGearARTFontStyles.UNDERLINE) == ImGearARTFontStyles.UNDERLINE);
+                return ((mark.FontStyleART & ImGearARTFontStyles.Underline) == ImGearARTFontStyles.Underline);
             }
             set
             {
                 if (value)
                 {
-                    mark.FontStyleART |= ImGearARTFontStyles.UNDERLINE;
+                    mark.FontStyleART |= ImGearARTFontStyles.Underline;
                 }
                 else
                 {
-                    mark.FontStyleART &= ~ImGearARTFontStyles.UNDERLINE;
+                    mark.FontStyleART &= ~ImGearARTFontStyles.Underline;
                 }
                 OnPropertyChanged();
             }

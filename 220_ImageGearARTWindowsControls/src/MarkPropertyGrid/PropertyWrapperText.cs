@@ -1,7 +1,6 @@
 using System;
 using ImageGear.Core;
 using ImageGear.Display;
-using ImageGear.Drawing;
 using ImageGear.Formats;
 using ImageGear.Processing;
 using System.Windows.Media;
@@ -32,13 +31,13 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             // This gives the grid something to show and edit before the border is made visible.
             this.border = this.mark.Border;
             if (this.border == null)
-                this.border = new ImGearARTBorder(new ImGearRGBQuad(0, 0, 0), 1, ImGearARTPenStyle.Solid);
+                this.border = new ImGearARTBorder(new ImGearRGBQuad(0, 0, 0), 1, ImGearARTPenStyle.SOLID);
             // The default callout uses the mark's width and one and a half times its height. For
             // example, a 200 by 40 mark gets a 200 by 60 callout, since integer arithmetic gives
             // 40 * 3 / 2 = 60.
             this.callout = this.mark.Callout;
             if (this.callout == null)
-                this.callout = new ImGearARTCallout(ImGearARTCalloutType.Straight, this.mark.Bounds.Width, this.mark.Bounds.Height * 3 / 2);
+                this.callout = new ImGearARTCallout(ImGearARTCalloutType.LINE, this.mark.Bounds.Width, this.mark.Bounds.Height * 3 / 2);
             // The default pin uses the given RGB colour with centre alignment. It is applied only
             // when the pin is made visible.
             this.pin = this.mark.Pin;
@@ -52,7 +51,7 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             // When no line is available, the local copy falls back to the same solid black width-1
             // default used for the border.
             if (this.calloutborder == null)
-                this.calloutborder = new ImGearARTBorder(new ImGearRGBQuad(0, 0, 0), 1, ImGearARTPenStyle.Solid);
+                this.calloutborder = new ImGearARTBorder(new ImGearRGBQuad(0, 0, 0), 1, ImGearARTPenStyle.SOLID);
         }
 
         #region Border
@@ -290,7 +289,7 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             // rather than Text.
             get
             {
-                if (mark.TextType != ImGearARTTextType.FreeText)
+                if (mark.TextType != ImGearARTTextType.DIRECT_TEXT)
                     throw new NotImplementedException();
                 return mark.ActualText;
             }
@@ -305,14 +304,14 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             // is not FreeText, and any access in FreeText mode throws.
             set
             {
-                if (mark.TextType == ImGearARTTextType.FreeText)
+                if (mark.TextType == ImGearARTTextType.DIRECT_TEXT)
                     throw new NotImplementedException();
                 mark.Text = value;
                 OnPropertyChanged();
             }
             get
             {
-                if (mark.TextType == ImGearARTTextType.FreeText)
+                if (mark.TextType == ImGearARTTextType.DIRECT_TEXT)
                     throw new NotImplementedException();
                 return mark.Text;
             }
@@ -486,14 +485,14 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             // pin is visible.
             set
             {
-                this.pin.Alignment = value;
+                this.pin.Alignment = (ImGearARTPinAlignment)value;
                 if (mark.Pin != null)
                     mark.Pin = this.pin;
                 OnPropertyChanged();
             }
             get
             {
-                return this.pin.Alignment;
+                return (ReadableImGearARTPinAlignment)this.pin.Alignment;
             }
         }
 

@@ -865,6 +865,9 @@ namespace ImageGear.ART
 		/// may return either name.
 		/// </summary>
 		RIGHT_BOTTOM = 3,
+		// The default alignment of a new pin on the WPF annotator's text property page (220). A new value,
+		// only its uniqueness matters; the text mark's pin switch keeps its string format for it.
+		Center = 4,
 	}
 
 	public enum ImGearARTSaveType : int
