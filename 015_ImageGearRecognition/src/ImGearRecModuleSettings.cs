@@ -41,7 +41,7 @@ namespace ImageGear.Recognition
                 case ImGearRecModule.PLUS3W:
                     return ImGearRecRecognitionModule.OMNIFONT_PLUS3W;
                 default:
-                    ImGearException.ThrowError( ImGearErrorCodes.InvalidParameter, module + " is not a recognition module." );
+                    ImGearException.ThrowError( ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, module + " is not a recognition module." );
                     return ImGearRecRecognitionModule.AUTO;
             }
         }
@@ -64,7 +64,7 @@ namespace ImageGear.Recognition
                     return ImGearRecModule.PLUS3W;
             }
 
-            ImGearException.ThrowError( ImGearErrorCodes.InvalidParameter, recognitionModule + " is not a recognition module.");
+            ImGearException.ThrowError( ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, recognitionModule + " is not a recognition module.");
             return ImGearRecModule.API;
             
         }

@@ -106,7 +106,7 @@ namespace ImageGear.Recognition
 			{
 				if ( ImGearRecOutputFormatCollection.a( value ) )
 				{
-					ImGearException.ThrowError( ImGearErrorCodes.InvalidParameter, "Unsupported output format", 0 );
+					ImGearException.ThrowError( ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Unsupported output format", 0 );
 					return;
 				}
                 int retval = NativeRecognition.RecSetOutputFormat( ImGearRecOutputManager.engineHandle, value );

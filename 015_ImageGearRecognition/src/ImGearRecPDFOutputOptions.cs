@@ -14,7 +14,7 @@ namespace ImageGear.Recognition
         private bool m_VisibleImage = true;
         private bool m_VisibleText = false;
         private bool m_ForceProportional = false;
-        private ImGearCompressions m_ImageCompression = ImGearCompressions.IG_COMPRESSION_DEFAULT;
+        private ImGearCompressions m_ImageCompression = ImGearCompressions.AUTO;
         private ImGearPDEFont m_FontSerif = null;
         private ImGearPDEFont m_FontSans = null;
         private ImGearPDEFont m_FontCourier = null;

@@ -241,10 +241,10 @@ namespace ImageGear.Recognition
 		public void SetLetters(ImGearRecLetter[] letters)
 		{
 			if (letters == null)
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_PARAMETER, "Incoming array is null");
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Incoming array is null");
 
 			if (letters.Length == 0)
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_PARAMETER, "Incoming array is empty");
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Incoming array is empty");
 
 			// enlarge the ImageGear array and fill it
 			NativeLetter structLetter = new NativeLetter();

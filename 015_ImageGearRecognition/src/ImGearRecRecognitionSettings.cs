@@ -349,7 +349,7 @@ namespace ImageGear.Recognition
 				{
 					// ThrowError is expected to throw; the return after it keeps an out-of-range
 					// value from reaching the engine if it does not.
-					ImGearException.ThrowError(ImGearErrorCodes.BAD_PARAMETER, 
+					ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, 
 						"Unsupported language");
 					return;
 				}

@@ -26,8 +26,8 @@ namespace ImageGear.Recognition
 		private ImGearRecOutputManager mOutputManager = null;
 		private ImGearRecPreprocessingSettings mPreprocessingSettings = null;
 		private ImGearRecRecognitionSettings mRecognitionSettings = null;
-		private static global::b.EngineLibrary kernelApiFix = new global::b.EngineLibrary("kernelapi.dll", "16.4.10157.906");
-		private static global::b.EngineLibrary recApiPlusFix = new global::b.EngineLibrary("RecAPIPlus.dll", "16.4.10157.906");
+		private static App.Metadata.LibraryLoader kernelApiFix = new App.Metadata.LibraryLoader("kernelapi.dll", "16.4.10157.906");
+		private static App.Metadata.LibraryLoader recApiPlusFix = new App.Metadata.LibraryLoader("RecAPIPlus.dll", "16.4.10157.906");
 		private ImGearRecProgressEventHandler mProgress = null;
 
 
@@ -100,10 +100,10 @@ namespace ImageGear.Recognition
                 mIsInitialized = true;
             RecognitionErrors.ThrowOnError(ret);
 
-            kernelApiFix.j( resourcePath );
+            kernelApiFix.LoadFromDirectory( resourcePath );
             if ( IsFeatureLicensed( ImGearRecLicenseFeature.FormattedOutput ) )
             {
-                recApiPlusFix.j(resourcePath);
+                recApiPlusFix.LoadFromDirectory(resourcePath);
             }
             mModules = new ImGearRecModuleCollection();
             mOutputManager = new ImGearRecOutputManager(this);
@@ -165,7 +165,7 @@ namespace ImageGear.Recognition
 					else
 						ret = NativeRecognition.kRecQuit();
 
-					if ( ret != 0 ) ImGearException.ThrowError( ImGearErrorCodes.RecognitionEngineError, "Engine closing error" );
+					if ( ret != 0 ) ImGearException.ThrowError( ImGearErrorCodes.REC_ENGINE_FAILURE, "Engine closing error" );
 					mIsInitialized = false;
 				}
 			}
@@ -178,8 +178,8 @@ namespace ImageGear.Recognition
             
 			imgInfo.Size.cx = (uint)page.DIB.Width;
 			imgInfo.Size.cy = (uint)page.DIB.Height;
-            imgInfo.DPI.cx = (uint)page.DIB.bm();
-            imgInfo.DPI.cy = (uint)page.DIB.bn();
+            imgInfo.DPI.cx = (uint)page.DIB.GetHorizontalDpi();
+            imgInfo.DPI.cy = (uint)page.DIB.GetVerticalDpi();
 			imgInfo.BytesPerLine = 0;
 			imgInfo.BitsPerPixel = 1;
 			imgInfo.IsPalette = -1; //TRUE
@@ -203,7 +203,7 @@ namespace ImageGear.Recognition
 				for ( int i = 0; i < page.DIB.Height; i++ )
 				{
 					int[] rasterContent = (int[])(object)page.DIB.GetRaster( i ).Content;
-                    global::b.BgrToRgbConverter.a(rasterContent, imagerow,0, numBytes);					
+                    App.Metadata.PixelStorage.UnpackRow(rasterContent, imagerow, 0, page.DIB.Width);					
 					// data appears to be an inverse of what hocr wants
 					if (!bWhiteIsZero)
 					{
@@ -227,9 +227,9 @@ namespace ImageGear.Recognition
 
 		private void GdipImport(ImGearRasterPage page, out IntPtr image)
 		{
-			ImGearRectangle imageBounds = page.DIB.a();
+			ImGearRectangle imageBounds = page.DIB.GetBounds();
 
-            Bitmap bitmap = Callbacks.ImageConverter.a( page.DIB, (ImGearDisplayChannels)null, page.ColorProfile, page.a(), imageBounds, imageBounds, imageBounds, ImGearInterpolationOptions.GetDefault(default(ImGearInterpolations)), default(IGResampleModes), new ImageGear.Core.ImGearRGBQuad(0, 0, 0), 42, 42);
+            Bitmap bitmap = Callbacks.ImageConverter.a( page.DIB, (ImGearDisplayChannels)null, page.ColorProfile, page.DisplayLUT, imageBounds, imageBounds, imageBounds, ImGearInterpolationOptions.GetDefault(default(ImGearInterpolations)), default(IGResampleModes), new ImageGear.Core.ImGearRGBQuad(0, 0, 0), 42, 42);
 			
 			// Lock the bits of the bitmap.
 			 Rectangle rect = new Rectangle(0,0, bitmap.Width, bitmap.Height);
@@ -259,14 +259,14 @@ namespace ImageGear.Recognition
 						imgInfo.IsPalette = -1;
 						break;
 					default:
-						ImGearException.ThrowError( ImGearErrorCodes.InvalidPixelFormat, "Unsupported pixel format: " + bmpData.PixelFormat );
+						ImGearException.ThrowError( ImGearErrorCodes.INVALID_BITCOUNT_FOR_FORMAT, "Unsupported pixel format: " + bmpData.PixelFormat );
 						break;
 				}
 
 				imgInfo.Size.cx = (uint)bmpData.Width;
 				imgInfo.Size.cy = (uint)bmpData.Height;
-                imgInfo.DPI.cx = (uint)page.DIB.bm();
-                imgInfo.DPI.cy = (uint)page.DIB.bn();
+                imgInfo.DPI.cx = (uint)page.DIB.GetHorizontalDpi();
+                imgInfo.DPI.cy = (uint)page.DIB.GetVerticalDpi();
 				imgInfo.BytesPerLine = (uint)bmpData.Stride;
 				imgInfo.BitsPerPixel = (ushort) bpp;
 				int ret = NativeRecognition.kRecSetImgFormat( ImGearRecOutputManager.engineHandle, IMG_LINEORDER.TOP_DOWN, IMG_PADDING.PAD_DWORDBOUNDARY, IMG_RGBORDER.COLOR_BGR );
@@ -358,13 +358,13 @@ namespace ImageGear.Recognition
 		/// </param>
 		public ImGearRecPage ImportPage( ImGearRasterPage page )
 		{
-			if (page.DIB.bm()==0 || page.DIB.bn()==0)
-				ImGearException.ThrowError( ImGearErrorCodes.SetImageResolutionFailed );
+			if (page.DIB.GetHorizontalDpi()==0 || page.DIB.GetVerticalDpi()==0)
+				ImGearException.ThrowError( ImGearErrorCodes.REC_ZERO_RESOLUTION );
 
             RecognitionErrors.LogMessage("Importing image into recognition engine");
 			IntPtr image;
 			// import the page - different logic if in 1bpp or not
-            if (page.DIB is global::b.NativeDib)
+            if (page.DIB is App.Metadata.RunLengthDib)
             {
                 Import32BitPacked( page, out image );
             }

@@ -21,3 +21,5 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("ImageGear.Formats.Office")]
 // The PDF format add-on (parts 065/127).
 [assembly: InternalsVisibleTo("ImageGear.Formats.PDF")]
+// The recognition (OCR) add-on (part 015).
+[assembly: InternalsVisibleTo("ImageGear.Recognition")]

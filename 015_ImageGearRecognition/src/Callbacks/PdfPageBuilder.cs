@@ -230,7 +230,7 @@ namespace ImageGear.Recognition.Callbacks
                     break;
 
                 default:
-                    ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.BAD_PARAMETER, "Unexpected bit depth", bitsPerPixel);
+                    ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Unexpected bit depth", bitsPerPixel);
                     break;
             }
 
@@ -269,7 +269,7 @@ namespace ImageGear.Recognition.Callbacks
             attrs.Flags = ImageGear.Formats.PDF.ImGearPDEImageAttrFlags.EXTERNAL;
             if (bitsPerPixel == 1)
             {
-                attrs.Flags |= ImageGear.Formats.PDF.ImGearPDEImageAttrFlags.IS_INDEXED;
+                attrs.Flags |= ImageGear.Formats.PDF.ImGearPDEImageAttrFlags.INDEXED;
             }
 
             attrs.Width = width;
@@ -301,13 +301,13 @@ namespace ImageGear.Recognition.Callbacks
             ImageGear.Formats.PDF.ImGearPDEFilterSpec filterSpec = new ImageGear.Formats.PDF.ImGearPDEFilterSpec();
             switch (encoding)
             {
-                case ImageGear.Formats.PDF.ImGearPDFTextEncoding.kHexEncoding:
+                case ImageGear.Formats.PDF.ImGearPDFTextEncoding.ASCII_HEX:
                     filterSpec.Name = new ImageGear.Formats.PDF.ImGearPDFAtom("ASCIIHexDecode");
                     break;
-                case ImageGear.Formats.PDF.ImGearPDFTextEncoding.k85Encoding:
+                case ImageGear.Formats.PDF.ImGearPDFTextEncoding.ASCII_85:
                     filterSpec.Name = new ImageGear.Formats.PDF.ImGearPDFAtom("ASCII85Decode");
                     break;
-                case ImageGear.Formats.PDF.ImGearPDFTextEncoding.kNoEncoding:
+                case ImageGear.Formats.PDF.ImGearPDFTextEncoding.NONE:
                     break;
             }
             return filterSpec;
@@ -325,23 +325,23 @@ namespace ImageGear.Recognition.Callbacks
 
             switch (uiCompression)
             {
-                case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_G3:
-                case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_G4:
-                case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_G32D:
+                case ImageGear.Formats.ImGearCompressions.CCITT_G3:
+                case ImageGear.Formats.ImGearCompressions.CCITT_G4:
+                case ImageGear.Formats.ImGearCompressions.CCITT_G32D:
                     filterSpec.Name = new ImageGear.Formats.PDF.ImGearPDFAtom("CCITTFaxDecode");
                     bas = new ImageGear.Formats.PDF.ImGearPDFBasDict(doc, false, 2);
                     atom.String = "K";
                     switch (uiCompression)
                     {
-                        case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_G4:
+                        case ImageGear.Formats.ImGearCompressions.CCITT_G4:
                             // K = -1 selects Group 4, K > 0 selects mixed 1D/2D Group 3, and K = 0
                             // selects pure 1D Group 3.
                             bas.PutInt(atom, false, -1);
                             break;
-                        case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_G32D:
+                        case ImageGear.Formats.ImGearCompressions.CCITT_G32D:
                             bas.PutInt(atom, false, 4);
                             break;
-                        case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_G3:
+                        case ImageGear.Formats.ImGearCompressions.CCITT_G3:
                             bas.PutInt(atom, false, 0);
                             break;
                     }
@@ -352,7 +352,7 @@ namespace ImageGear.Recognition.Callbacks
                     filterSpec.DecodeParams = bas;
                     filterSpec.EncodeParams = bas;
                     break;
-                case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_JPEG:
+                case ImageGear.Formats.ImGearCompressions.JPEG:
                     filterSpec.Name = new ImageGear.Formats.PDF.ImGearPDFAtom("DCTDecode");
                     bas = new ImageGear.Formats.PDF.ImGearPDFBasDict(doc, false, 3);
                     atom.String = "Columns";
@@ -366,20 +366,20 @@ namespace ImageGear.Recognition.Callbacks
                     filterSpec.DecodeParams = bas;
                     filterSpec.EncodeParams = bas;
                     break;
-                case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_LZW:
+                case ImageGear.Formats.ImGearCompressions.LZW:
                     filterSpec.Name = new ImageGear.Formats.PDF.ImGearPDFAtom("LZWDecode");
                     break;
-                case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_PACKBITS:
+                case ImageGear.Formats.ImGearCompressions.PACKED_BITS:
                     filterSpec.Name = new ImageGear.Formats.PDF.ImGearPDFAtom("RunLengthDecode");
                     break;
-                case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_FLATE:
+                case ImageGear.Formats.ImGearCompressions.DEFLATE:
                     filterSpec.Name = new ImageGear.Formats.PDF.ImGearPDFAtom("FlateDecode");
                     break;
-                case ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_NONE:
+                case ImageGear.Formats.ImGearCompressions.NONE:
                     filterSpec = null;
                     break;
                 default:
-                    ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.UNSUPPORTED_INDEX);
+                    ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.INVALID_COMPRESSION);
                     break;
             }
 
@@ -406,7 +406,7 @@ namespace ImageGear.Recognition.Callbacks
             // init filters
             ImageGear.Formats.PDF.ImGearPDEFilterArray filterArray = new ImageGear.Formats.PDF.ImGearPDEFilterArray();
             // ASCII85 is added first, so the image stream is compressed and then ASCII85 encoded.
-            ImageGear.Formats.PDF.ImGearPDEFilterSpec textFilter = PrepareTextFilter(ImageGear.Formats.PDF.ImGearPDFTextEncoding.k85Encoding);
+            ImageGear.Formats.PDF.ImGearPDEFilterSpec textFilter = PrepareTextFilter(ImageGear.Formats.PDF.ImGearPDFTextEncoding.ASCII_85);
             if (textFilter != null)
             {
                 filterArray.AddSpec(textFilter);
@@ -415,19 +415,19 @@ namespace ImageGear.Recognition.Callbacks
             // The default is chosen per depth: G4 for bilevel images, Flate for 4-bit and 8-bit,
             // and JPEG for 24-bit. Other depths keep the default value, and
             // PrepareImageCompression then throws for it.
-            if (uiCompression == ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_DEFAULT)
+            if (uiCompression == ImageGear.Formats.ImGearCompressions.AUTO)
             {
                 switch (bitsPerPixel)
                 {
                     case 1:
-                        uiCompression = ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_G4;
+                        uiCompression = ImageGear.Formats.ImGearCompressions.CCITT_G4;
                         break;
                     case 4:
                     case 8:
-                        uiCompression = ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_FLATE;
+                        uiCompression = ImageGear.Formats.ImGearCompressions.DEFLATE;
                         break;
                     case 24:
-                        uiCompression = ImageGear.Formats.ImGearCompressions.IG_COMPRESSION_JPEG;
+                        uiCompression = ImageGear.Formats.ImGearCompressions.JPEG;
                         break;
                 }
             }
@@ -439,7 +439,7 @@ namespace ImageGear.Recognition.Callbacks
             }
 
             // init image object
-            ImageGear.Formats.PDF.ImGearPDEImage imageObj = new ImageGear.Formats.PDF.ImGearPDEImage(attrs, matrix, ImageGear.Formats.PDF.ImGearPDEImageDataFlags.IMAGEDATAFLAG_USEFILTERS, colorSpace, null, filterArray, null, data);
+            ImageGear.Formats.PDF.ImGearPDEImage imageObj = new ImageGear.Formats.PDF.ImGearPDEImage(attrs, matrix, ImageGear.Formats.PDF.ImGearPDEImageDataFlags.ENCODED, colorSpace, null, filterArray, null, data);
 
             // close object refs
             if (colorSpace != null)
@@ -527,8 +527,8 @@ namespace ImageGear.Recognition.Callbacks
             {
                 // When drawing onto an existing page, the scales are stretched so that the image
                 // maps onto that page's own media box.
-                int pgWidth2 = apage.GetMediaBox().Right - apage.GetMediaBox().Left;
-                int pgHeight2 = apage.GetMediaBox().Top - apage.GetMediaBox().Bottom;
+                int pgWidth2 = apage.MediaRect.Right - apage.MediaRect.Left;
+                int pgHeight2 = apage.MediaRect.Top - apage.MediaRect.Bottom;
                 scaleX *= (double)pgWidth2 / (double)pgWidth;
                 scaleY *= (double)pgHeight2 / (double)pgHeight;
                 pgWidth = pgWidth2;
@@ -619,12 +619,12 @@ namespace ImageGear.Recognition.Callbacks
                 ImageGear.Formats.PDF.ImGearPDEImage imageObj = PrepareImage(page, doc, options.ImageCompression, 0, 0, pgWidth, pgHeight);
                 if (imageObj != null)
                 {
-                    ImageGear.Formats.PDF.ImGearPDEInsertElement insertOptions = ImageGear.Formats.PDF.ImGearPDEInsertElement.INSERTOPTION_TOP;
+                    ImageGear.Formats.PDF.ImGearPDEInsertElement insertOptions = ImageGear.Formats.PDF.ImGearPDEInsertElement.AFTER_LAST;
                     if (options.VisibleText)
                     {
                         // Visible text must stay above the image, so the image goes to the bottom.
                         // Hidden text leaves the image on top.
-                        insertOptions = ImageGear.Formats.PDF.ImGearPDEInsertElement.INSERTOPTION_BOTTOM;
+                        insertOptions = ImageGear.Formats.PDF.ImGearPDEInsertElement.BEFORE_FIRST;
                     }
 
                     // insert image object

@@ -53,14 +53,14 @@ namespace ImageGear.Recognition.Callbacks
 					case ImGearRecErrorCodes.NO_TXT_WARN:
 					case ImGearRecErrorCodes.OCR_NO_MODULE_WARN:
 					case ImGearRecErrorCodes.SPL_NOMORE_WARN:
-						ImGearWarning.IgnoreError(ImGearErrorCodes.SPECIALIZED_ERROR, message);
+						ImGearWarning.Warning(ImGearErrorCodes.REC_FAILURE, message);
 						return;
 				}
 			}
 			catch
 			{
 			}
-			ImGearException.ThrowError(ImGearErrorCodes.SPECIALIZED_ERROR, message);
+			ImGearException.ThrowError(ImGearErrorCodes.REC_FAILURE, message);
 		}
 
 		internal static void ToNativeRect(IImGearRectangle rectangle, ref RECT nativeRect)

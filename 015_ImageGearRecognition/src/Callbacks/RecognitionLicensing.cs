@@ -141,16 +141,15 @@ namespace ImageGear.Recognition.Callbacks
 
 		private static bool IsCoreFeatureLicensed(ImGearLicenseFeature feature)
 		{
-			// The result of IsLicensed is ignored; the answer comes from IsUsable, which is read
-			// right after it.
-			ImGearLicense.IsLicensed(feature, 10);
-			return ImGearLicense.IsUsable();
+			// The feature is registered at level 10, then the pending licences are committed.
+			ImGearLicense.ApplyFeatureLimit(feature, 10);
+			return ImGearLicense.IsLicensed();
 		}
 
 		internal static bool AreFeaturesLicensed(IGRecFeatures features)
 		{
 			// Only the OCR bit is checked; any other feature bits pass without a license lookup.
-			if ((features & IGRecFeatures.OCR) != 0 && !IsCoreFeatureLicensed(ImGearLicenseFeature.LAYOUT_RECOGNITION))
+			if ((features & IGRecFeatures.OCR) != 0 && !IsCoreFeatureLicensed(ImGearLicenseFeature.REC_OCR))
 			{
 				return false;
 			}
@@ -171,14 +170,14 @@ namespace ImageGear.Recognition.Callbacks
 			{
 				// Throws NOT_LICENSED with the feature name in the message, whereas
 				// AreFeaturesLicensed only reports false.
-				EnsureCoreFeatureLicensed(ImGearLicenseFeature.LAYOUT_RECOGNITION, OcrFeatureName);
+				EnsureCoreFeatureLicensed(ImGearLicenseFeature.REC_OCR, OcrFeatureName);
 			}
 		}
 
 		internal static void RequireRecognitionLicense()
 		{
-			ImGearLicense.IsLicensed(ImGearLicenseFeature.LAYOUT_RECOGNITION, 10);
-			bool usable = ImGearLicense.IsUsable();
+			ImGearLicense.ApplyFeatureLimit(ImGearLicenseFeature.REC_OCR, 10);
+			bool usable = ImGearLicense.IsLicensed();
 			if (!usable)
 			{
 				ImGearException.ThrowError(ImGearErrorCodes.NOT_LICENSED, "Recognition is not licensed.");
@@ -192,9 +191,9 @@ namespace ImageGear.Recognition.Callbacks
 			switch (requested)
 			{
 				case ImGearRecLicenseFeature.Ocr:
-					return IsCoreFeatureLicensed(ImGearLicenseFeature.LAYOUT_RECOGNITION);
+					return IsCoreFeatureLicensed(ImGearLicenseFeature.REC_OCR);
 				case ImGearRecLicenseFeature.FormattedOutput:
-					return IsCoreFeatureLicensed(ImGearLicenseFeature.WORD_OUTPUT);
+					return IsCoreFeatureLicensed(ImGearLicenseFeature.REC_PLUS);
 				default:
 					return false;
 			}

@@ -21,6 +21,19 @@ namespace ImageGear.Formats.PDF
         public int Top;
         public int Right;
         public int Bottom;
+
+        public ImGearPDFFixedRect()
+        {
+        }
+
+        // Named by the recognition add-on (015), which makes a page's media box from its corners.
+        public ImGearPDFFixedRect(int left, int top, int right, int bottom)
+        {
+            Left = left;
+            Top = top;
+            Right = right;
+            Bottom = bottom;
+        }
     }
 
     [StructLayout(LayoutKind.Sequential)]
@@ -46,6 +59,10 @@ namespace ImageGear.Formats.PDF
     [StructLayout(LayoutKind.Sequential)]
     public sealed class ImGearPDETextState
     {
+        // Named by the recognition add-on (015): the horizontal scale (fixed, in percent) and the
+        // text render mode of a run.
+        public int Scale;
+        public int RenderMode;
     }
 
     /// <summary>
@@ -64,6 +81,52 @@ namespace ImageGear.Formats.PDF
         {
             NativeObject = state;
         }
+
+        // Named by the recognition add-on (015): the stroke and fill colour specs, miter limit,
+        // flatness and line width (fixed values) of its text runs, kept in the native record.
+        public ImGearPDEColorSpec StrokeColorSpec { get { return new ImGearPDEColorSpec(NativeObject, true); } }
+
+        public ImGearPDEColorSpec FillColorSpec { get { return new ImGearPDEColorSpec(NativeObject, false); } }
+
+        public int MiterLimit { get { return NativeObject.MiterLimit; } set { NativeObject.MiterLimit = value; } }
+
+        public int Flatness { get { return NativeObject.Flatness; } set { NativeObject.Flatness = value; } }
+
+        public int LineWidth { get { return NativeObject.LineWidth; } set { NativeObject.LineWidth = value; } }
+
+        /// <summary>
+        /// The record holds no native object of its own: the colour spaces stay with their owners.
+        /// </summary>
+        public void Dispose()
+        {
+        }
+    }
+
+    /// <summary>
+    /// A stroke or fill colour spec of a graphic state (its colour space, by native handle).
+    /// </summary>
+    public sealed class ImGearPDEColorSpec
+    {
+        private readonly FileStorage.NativeGraphicState state;
+        private readonly bool stroke;
+
+        internal ImGearPDEColorSpec(FileStorage.NativeGraphicState state, bool stroke)
+        {
+            this.state = state;
+            this.stroke = stroke;
+        }
+
+        public ImGearPDEColorSpace Space
+        {
+            set
+            {
+                IntPtr handle = value == null ? IntPtr.Zero : value.Native;
+                if (stroke)
+                    state.StrokeSpace = handle;
+                else
+                    state.FillSpace = handle;
+            }
+        }
     }
 
     [StructLayout(LayoutKind.Sequential)]
@@ -76,6 +139,10 @@ namespace ImageGear.Formats.PDF
     [StructLayout(LayoutKind.Sequential)]
     public sealed class ImGearPDEFontAttrs
     {
+        // Named by the recognition add-on (015): the font's name, type and encoding atoms.
+        public ImGearPDFAtom Name;
+        public ImGearPDFAtom Type;
+        public ImGearPDFAtom Encoding;
     }
 
     [StructLayout(LayoutKind.Sequential)]
@@ -193,9 +260,20 @@ namespace ImageGear.Formats.PDF
     /// <summary>
     /// Colour-space data, over its native record.
     /// </summary>
-    public sealed class ImGearPDEColorData
+    public class ImGearPDEColorData
     {
         internal FileStorage.ColorSpaceParams ColorData = new FileStorage.ColorSpaceParams();
+    }
+
+    /// <summary>
+    /// Named by the recognition add-on (015): the data of an Indexed colour space (base space,
+    /// highest index, RGB look-up bytes).
+    /// </summary>
+    public sealed class ImGearPDEColorDataIndexed : ImGearPDEColorData
+    {
+        public ImGearPDEColorSpace BaseColorSpace;
+        public int HiVal;
+        public byte[] LookUp;
     }
 }
 
@@ -206,6 +284,11 @@ namespace FileStorage
     [StructLayout(LayoutKind.Sequential)]
     internal sealed class NativeGraphicState
     {
+        public IntPtr StrokeSpace;
+        public IntPtr FillSpace;
+        public int LineWidth;
+        public int MiterLimit;
+        public int Flatness;
     }
 
     /// <summary>

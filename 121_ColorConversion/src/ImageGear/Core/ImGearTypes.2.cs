@@ -666,7 +666,9 @@ namespace ImageGear.Core
         // Named by the PDF add-on (065/127): the engine could not open a document, and an
         // operation that the document's permissions refuse.
         FILE_OPEN_FAILED,
-        OPERATION_NOT_PERMITTED
+        OPERATION_NOT_PERMITTED,
+        // Named by the recognition add-on (015): a user-dictionary call made before the dictionary is open.
+        INVALID_OPERATION
 
     };
 
