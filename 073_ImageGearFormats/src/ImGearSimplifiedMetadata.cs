@@ -14,15 +14,15 @@ namespace ImageGear.Formats
       public static void Initialize()
       {
          // activate the Simplified Metadata component
-         ImageGear.Core.ImGearLicense.a( ImageGear.Core.ImGearLicenseFeature.SimplifiedMetadata, "Simplified Metadata component" );
+         ImageGear.Core.ImGearLicense.RequireFeature( ImageGear.Core.ImGearLicenseFeature.FORMATS_METADATA, "Simplified Metadata component" );
          
-         // register all filters
-         ImGearFileFormats.Filters.a( new b.a() );
+         // register all filters (the IPTC, XMP and XMP-TIFF accessors of this library)
+         ImGearFileFormats.Filters.AddMetadata( new Simplified.Metadata.ImGearIPTCFormatAccessor() );
          // The filters are registered only after the license call. If activation throws, none of
          // them get registered.
-         ImGearFileFormats.Filters.a( new MetadataFilters.ImGearEXIFMetadataFilter() );
-         ImGearFileFormats.Filters.a( new a.j() );
-         ImGearFileFormats.Filters.a( new d.a() );
+         ImGearFileFormats.Filters.AddMetadata( new MetadataFilters.ImGearEXIFMetadataFilter() );
+         ImGearFileFormats.Filters.AddMetadata( new MetadataManager.ImGearXMPMetadataManager() );
+         ImGearFileFormats.Filters.AddMetadata( new XMP.TIFF.TIFFXMPTraverser() );
       }
    }
 }

@@ -23,3 +23,5 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("ImageGear.Formats.PDF")]
 // The recognition (OCR) add-on (part 015).
 [assembly: InternalsVisibleTo("ImageGear.Recognition")]
+// The XMP, EXIF, IPTC and TIFF metadata accessors (parts 073/234).
+[assembly: InternalsVisibleTo("ImageGear.Formats.XMP")]

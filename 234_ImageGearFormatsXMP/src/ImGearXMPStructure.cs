@@ -1,11 +1,9 @@
-using A;
-
 namespace ImageGear.Formats.XMP
 {
     public abstract class ImGearXMPStructure : ImGearXMPValue
     {
-        internal abstract void SD(BCD[] data);
-        internal abstract BCD[] TD();
+        internal abstract void SetValues(NameAndValue[] data);
+        internal abstract NameAndValue[] GetValues();
 
         public ImGearXMPStructure()
             : base()
@@ -13,12 +11,12 @@ namespace ImageGear.Formats.XMP
         }
 
         /// <summary>
-        /// Calls the derived SD before the derived constructor body runs, so a derived constructor
-        /// body must not reset the fields SD fills.
+        /// Calls the derived SetValues before the derived constructor body runs, so a derived constructor
+        /// body must not reset the fields SetValues fills.
         /// </summary>
-        internal ImGearXMPStructure(BCD[] datas)
+        internal ImGearXMPStructure(NameAndValue[] datas)
         {
-            SD(datas);
+            SetValues(datas);
         }
     }
 }

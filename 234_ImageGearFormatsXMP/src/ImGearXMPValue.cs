@@ -1,12 +1,10 @@
-using A;
-
 namespace ImageGear.Formats.XMP
 {
     /// <summary>
-    /// Base for XMP values that can be set from a single text field through SD.
+    /// Base for XMP values that can be set from a single text field through SetValueFromString.
     /// </summary>
     public abstract class ImGearXMPValue
     {
-        internal abstract void SD(string value);
+        internal abstract void SetValueFromString(string value);
     }
 }

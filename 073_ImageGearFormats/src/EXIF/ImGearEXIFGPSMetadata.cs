@@ -179,7 +179,7 @@ namespace ImageGear.Formats.EXIF
          {
             case 'K': return ImGearEXIFGPSDistanceReference.Kilometers;
             case 'M': return ImGearEXIFGPSDistanceReference.Miles;
-            case 'N': return ImGearEXIFGPSDistanceReference.NauticalMiles;
+            case 'N': return ImGearEXIFGPSDistanceReference.Knots;
          }
          return null;
       }
@@ -193,8 +193,8 @@ namespace ImageGear.Formats.EXIF
             return null;
          switch ( val.ToUpper()[0] )
          {
-            case 'A': return ImGearEXIFGPSStatus.MeasurementInProgress;
-            case 'V': return ImGearEXIFGPSStatus.MeasurementInterrupted;
+            case 'A': return ImGearEXIFGPSStatus.InProgress;
+            case 'V': return ImGearEXIFGPSStatus.Interoperability;
          }
          return null;
       }
@@ -208,8 +208,8 @@ namespace ImageGear.Formats.EXIF
             return null;
          switch ( val.ToUpper()[0] )
          {
-            case '2': return ImGearEXIFGPSMeasureMode.TwoDimensional;
-            case '3': return ImGearEXIFGPSMeasureMode.ThreeDimensional;
+            case '2': return ImGearEXIFGPSMeasureMode.Mode2D;
+            case '3': return ImGearEXIFGPSMeasureMode.Mode3D;
          }
          return null;
       }
@@ -289,7 +289,7 @@ namespace ImageGear.Formats.EXIF
          {
             case ImGearEXIFGPSDistanceReference.Kilometers:    return "K";
             case ImGearEXIFGPSDistanceReference.Miles:         return "M";
-            case ImGearEXIFGPSDistanceReference.NauticalMiles: return "N";
+            case ImGearEXIFGPSDistanceReference.Knots: return "N";
          }
          return null;
       }
@@ -303,8 +303,8 @@ namespace ImageGear.Formats.EXIF
             return null;
          switch ( (ImGearEXIFGPSStatus)val)
          {
-            case ImGearEXIFGPSStatus.MeasurementInProgress:  return "A";
-            case ImGearEXIFGPSStatus.MeasurementInterrupted: return "V";
+            case ImGearEXIFGPSStatus.InProgress:  return "A";
+            case ImGearEXIFGPSStatus.Interoperability: return "V";
          }
          return null;
       }
@@ -318,8 +318,8 @@ namespace ImageGear.Formats.EXIF
             return null;
          switch ( (ImGearEXIFGPSMeasureMode)val)
          {
-            case ImGearEXIFGPSMeasureMode.TwoDimensional:   return "2";
-            case ImGearEXIFGPSMeasureMode.ThreeDimensional: return "3";
+            case ImGearEXIFGPSMeasureMode.Mode2D:   return "2";
+            case ImGearEXIFGPSMeasureMode.Mode3D: return "3";
          }
          return null;
       }
@@ -368,8 +368,8 @@ namespace ImageGear.Formats.EXIF
       /// <summary>
       /// Default constructor. Creates a new empty set of metadata.
       /// </summary>
-      public ImGearEXIFGPSMetadata() : base( new ImageGear.Core.ImGearMetadataTree( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS,
-                                                                System.Convert.ToInt32(ImageGear.Formats.ImGearEXIFGPSTagIDs.GPSDirectoryID) ) )
+      public ImGearEXIFGPSMetadata() : base( new ImageGear.Core.ImGearMetadataTree( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS,
+                                                                System.Convert.ToInt32(ImageGear.Formats.ImGearEXIFGPSTagIDs.FORMAT) ) )
       {}
 
       #region Properties
@@ -380,8 +380,8 @@ namespace ImageGear.Formats.EXIF
           public byte[] VersionID
       { 
          // The version is kept as raw bytes and is not turned into a string.
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.VersionID ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.VersionID, value ); }
+         get { return MetadataTree.GetUInt8Array( ImageGear.Formats.ImGearEXIFGPSTagIDs.VERSIONID ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.VERSIONID, value ); }
       }
 
       /// <summary>
@@ -389,10 +389,10 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSLatitudeReference? LatitudeReference
       {
-         get { return ConvertLatitudeReferenceToEnum ( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.LatitudeReference) ); }
+         get { return ConvertLatitudeReferenceToEnum ( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.LATITUDEREF) ); }
          // Setting null stores a null string through the same setter. What that does to the tag
          // depends on the tree.
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.LatitudeReference, ConvertLatitudeReferenceToStr( value ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.LATITUDEREF, ConvertLatitudeReferenceToStr( value ) ); }
       }
 
       /// <summary>
@@ -401,8 +401,8 @@ namespace ImageGear.Formats.EXIF
       public ImageGear.Core.ImGearRationalUInt[] Latitude
       {
          // Read as three rationals, but the getter does not check the array length.
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.Latitude ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.Latitude, value ); }
+         get { return MetadataTree.GetRationalUIntArray( ImageGear.Formats.ImGearEXIFGPSTagIDs.LATITUDE ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.LATITUDE, value ); }
       }
 
       /// <summary>
@@ -410,8 +410,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSLongitudeReference? LongitudeReference
       {
-         get { return ConvertLongitudeReferenceToEnum ( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.LongitudeReference ) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.LongitudeReference, ConvertLongitudeReferenceToStr( value ) ); }
+         get { return ConvertLongitudeReferenceToEnum ( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.LONGITUDEREF ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.LONGITUDEREF, ConvertLongitudeReferenceToStr( value ) ); }
       }
 
       /// <summary>
@@ -419,8 +419,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImageGear.Core.ImGearRationalUInt[] Longitude
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.Longitude ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.Longitude, value ); }
+         get { return MetadataTree.GetRationalUIntArray( ImageGear.Formats.ImGearEXIFGPSTagIDs.LONGITUDE ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.LONGITUDE, value ); }
       }
       
       /// <summary>
@@ -432,7 +432,7 @@ namespace ImageGear.Formats.EXIF
          {
             // This tag is held as a ushort. The value is cast to the enum without a range check,
             // so an undeclared number passes through unchanged.
-            System.Nullable<ushort> obj = c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.AltitudeReference );
+            System.Nullable<ushort> obj = MetadataTree.GetUInt16( ImageGear.Formats.ImGearEXIFGPSTagIDs.ALTITUDEREF );
             if ( !obj.HasValue )
                return null;
             return ( new System.Nullable<ImGearEXIFGPSAltitudeReference>( (ImGearEXIFGPSAltitudeReference)obj.GetValueOrDefault() ) );
@@ -440,7 +440,7 @@ namespace ImageGear.Formats.EXIF
          set 
          {
             // Null is passed on as a null ushort rather than being mapped to a default member.
-            c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.AltitudeReference, ( value.HasValue ? (System.Nullable<ushort>)(ushort)value.GetValueOrDefault() : (System.Nullable<ushort>)null ) );
+            MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.ALTITUDEREF, ( value.HasValue ? (System.Nullable<ushort>)(ushort)value.GetValueOrDefault() : (System.Nullable<ushort>)null ) );
          }
       }
 
@@ -449,8 +449,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public System.Nullable<ImageGear.Core.ImGearRationalUInt> Altitude
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.Altitude); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.Altitude, value ); }
+         get { return MetadataTree.GetRationalUInt( ImageGear.Formats.ImGearEXIFGPSTagIDs.ALTITUDE); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.ALTITUDE, value ); }
       }
 
       /// <summary> 
@@ -459,8 +459,8 @@ namespace ImageGear.Formats.EXIF
       public ImageGear.Core.ImGearRationalUInt[] TimeStamp
       {
          // Hour, minute and second are rationals, so fractional seconds can be kept.
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.TimeStamp ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.TimeStamp, value ); }
+         get { return MetadataTree.GetRationalUIntArray( ImageGear.Formats.ImGearEXIFGPSTagIDs.TIMESTAMP ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.TIMESTAMP, value ); }
       }
 
       /// <summary>
@@ -468,8 +468,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public string Satellites
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.Satellites ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.Satellites, value ); }
+         get { return MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.SATELLITES ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.SATELLITES, value ); }
       }
 
       /// <summary>
@@ -477,8 +477,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSStatus? Status
       {
-         get { return ConvertStatusToEnum( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.Status ) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.Status, ConvertStatusToStr( value ) ); }
+         get { return ConvertStatusToEnum( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.STATUS ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.STATUS, ConvertStatusToStr( value ) ); }
       }
 
       /// <summary>
@@ -486,8 +486,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSMeasureMode? MeasureMode
       {
-         get { return ConvertMeasureModeToEnum( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.MeasureMode ) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.MeasureMode, ConvertMeasureModeToStr( value ) ); }
+         get { return ConvertMeasureModeToEnum( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.MEASUREMODE ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.MEASUREMODE, ConvertMeasureModeToStr( value ) ); }
       }
 
       /// <summary>
@@ -495,16 +495,16 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public System.Nullable<ImageGear.Core.ImGearRationalUInt> DOP
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DOP ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DOP, value ); }
+         get { return MetadataTree.GetRationalUInt( ImageGear.Formats.ImGearEXIFGPSTagIDs.DOP ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DOP, value ); }
       }
       /// <summary>
       /// Unit of speed.
       /// </summary>
       public ImGearEXIFGPSSpeedReference? SpeedReference
       {
-         get { return ConvertSpeedReferenceToEnum( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.SpeedReference) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.SpeedReference, ConvertSpeedReferenceToStr( value ) ); }
+         get { return ConvertSpeedReferenceToEnum( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.SPEEDREF) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.SPEEDREF, ConvertSpeedReferenceToStr( value ) ); }
       }
 
       /// <summary>
@@ -512,8 +512,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public System.Nullable<ImageGear.Core.ImGearRationalUInt> Speed
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.Speed ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.Speed, value ); }
+         get { return MetadataTree.GetRationalUInt( ImageGear.Formats.ImGearEXIFGPSTagIDs.SPEED ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.SPEED, value ); }
       }
 
       /// <summary>
@@ -521,8 +521,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSDirectionReference? TrackReference
       {
-         get { return ConvertDirectionReferenceToEnum( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.TrackReference ) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.TrackReference, ConvertDirectionReferenceToStr( value ) ); }
+         get { return ConvertDirectionReferenceToEnum( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.TRACKREF ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.TRACKREF, ConvertDirectionReferenceToStr( value ) ); }
       }
 
       /// <summary>
@@ -530,8 +530,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public System.Nullable<ImageGear.Core.ImGearRationalUInt> Track
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.Track ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.Track, value ); }
+         get { return MetadataTree.GetRationalUInt( ImageGear.Formats.ImGearEXIFGPSTagIDs.TRACK ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.TRACK, value ); }
       }
 
       /// <summary>
@@ -539,8 +539,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSDirectionReference? ImgDirectionReference
       {
-         get { return ConvertDirectionReferenceToEnum( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.ImgDirectionReference ) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.ImgDirectionReference, ConvertDirectionReferenceToStr( value ) ); }
+         get { return ConvertDirectionReferenceToEnum( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.IMGDIRECTIONREF ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.IMGDIRECTIONREF, ConvertDirectionReferenceToStr( value ) ); }
       }
 
       /// <summary>
@@ -548,8 +548,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public System.Nullable<ImageGear.Core.ImGearRationalUInt> ImgDirection
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.ImgDirection ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.ImgDirection, value ); }
+         get { return MetadataTree.GetRationalUInt( ImageGear.Formats.ImGearEXIFGPSTagIDs.IMGDIRECTION ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.IMGDIRECTION, value ); }
       }
 
       /// <summary>
@@ -557,8 +557,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public string MapDatum
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.MapDatum ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.MapDatum, value ); }
+         get { return MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.MAPDATUM ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.MAPDATUM, value ); }
       }
 
       /// <summary>
@@ -566,8 +566,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSLatitudeReference? DestLatitudeReference
       {
-         get { return ConvertLatitudeReferenceToEnum( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DestLatitudeReference ) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DestLatitudeReference, ConvertLatitudeReferenceToStr( value ) ); }
+         get { return ConvertLatitudeReferenceToEnum( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTLATITUDEREF ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTLATITUDEREF, ConvertLatitudeReferenceToStr( value ) ); }
       }
 
       /// <summary>
@@ -575,8 +575,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImageGear.Core.ImGearRationalUInt[] DestLatitude
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DestLatitude); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DestLatitude, value ); }
+         get { return MetadataTree.GetRationalUIntArray( ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTLATITUDE); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTLATITUDE, value ); }
       }
 
       /// <summary>
@@ -584,8 +584,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSLongitudeReference? DestLongitudeReference
       {
-         get { return ConvertLongitudeReferenceToEnum( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DestLongitudeReference ) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DestLongitudeReference, ConvertLongitudeReferenceToStr( value ) ); }
+         get { return ConvertLongitudeReferenceToEnum( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTLONGITUDEREF ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTLONGITUDEREF, ConvertLongitudeReferenceToStr( value ) ); }
       }
 
       /// <summary>
@@ -593,8 +593,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImageGear.Core.ImGearRationalUInt[] DestLongitude
       {
-         get {return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DestLongitude ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DestLongitude, value ); }
+         get {return MetadataTree.GetRationalUIntArray( ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTLONGITUDE ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTLONGITUDE, value ); }
       }
 
       /// <summary>
@@ -602,8 +602,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSDirectionReference? DestBearingReference
       {
-         get { return ConvertDirectionReferenceToEnum( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DestBearingReference ) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DestBearingReference, ConvertDirectionReferenceToStr( value ) ); }
+         get { return ConvertDirectionReferenceToEnum( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTBEARINGREF ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTBEARINGREF, ConvertDirectionReferenceToStr( value ) ); }
       }
 
       /// <summary>
@@ -611,8 +611,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public System.Nullable<ImageGear.Core.ImGearRationalUInt> DestBearing
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DestBearing ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DestBearing, value ); }
+         get { return MetadataTree.GetRationalUInt( ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTBEARING ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTBEARING, value ); }
       }
 
       /// <summary>
@@ -620,8 +620,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public ImGearEXIFGPSDistanceReference? DestDistanceReference
       {
-         get {return ConvertDistanceReferenceToEnum( c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DestDistanceReference ) ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DestDistanceReference, ConvertDistanceReferenceToStr( value ) ); }
+         get {return ConvertDistanceReferenceToEnum( MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTDISTANCEREF ) ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTDISTANCEREF, ConvertDistanceReferenceToStr( value ) ); }
       }
 
       /// <summary>
@@ -629,8 +629,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public System.Nullable<ImageGear.Core.ImGearRationalUInt> DestDistance
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DestDistance ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DestDistance, value); }
+         get { return MetadataTree.GetRationalUInt( ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTDISTANCE ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DESTDISTANCE, value); }
       }
 
       /// <summary>
@@ -638,8 +638,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public byte[] ProcessingMethod
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.ProcessingMethod ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.ProcessingMethod, value ); }
+         get { return MetadataTree.GetUInt8Array( ImageGear.Formats.ImGearEXIFGPSTagIDs.PROCESSINGMETHOD ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.PROCESSINGMETHOD, value ); }
       }
 
       /// <summary>
@@ -647,8 +647,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public byte[] AreaInformation
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.AreaInformation ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.AreaInformation, value ); }
+         get { return MetadataTree.GetUInt8Array( ImageGear.Formats.ImGearEXIFGPSTagIDs.AREAINFORMATION ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.AREAINFORMATION, value ); }
       }
 
       /// <summary>
@@ -656,8 +656,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public string DateStamp
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.DateStamp ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DateStamp, value ); }
+         get { return MetadataTree.GetString( ImageGear.Formats.ImGearEXIFGPSTagIDs.DATESTAMP ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DATESTAMP, value ); }
       }
 
       /// <summary>
@@ -668,13 +668,13 @@ namespace ImageGear.Formats.EXIF
          get { 
             // Held as a ushort like AltitudeReference. An undeclared number is cast to the enum
             // unchecked.
-            System.Nullable<ushort> obj = c().a( ImageGear.Formats.ImGearEXIFGPSTagIDs.Differential ); 
+            System.Nullable<ushort> obj = MetadataTree.GetUInt16( ImageGear.Formats.ImGearEXIFGPSTagIDs.DIFFERENTIAL ); 
             if ( !obj.HasValue )
                return null;
             return new System.Nullable<ImGearEXIFGPSDifferential>( ( ImGearEXIFGPSDifferential )obj.GetValueOrDefault() );
          }
          // Null is passed on as a null ushort, so the writer decides what absence means.
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFGPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.Differential, value.HasValue ? (System.Nullable<ushort>)(ushort)value.GetValueOrDefault() : (System.Nullable<ushort>)null ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_GPS, ImageGear.Formats.ImGearEXIFGPSTagIDs.DIFFERENTIAL, value.HasValue ? (System.Nullable<ushort>)(ushort)value.GetValueOrDefault() : (System.Nullable<ushort>)null ); }
       }
       #endregion
    }

@@ -14,8 +14,8 @@ namespace ImageGear.Formats.EXIF
       /// <summary>
       /// Default constructor. Creates a new empty set of metadata.
       /// </summary>
-      public ImGearEXIFInteropMetadata() : base( new ImageGear.Core.ImGearMetadataTree( ImageGear.Formats.ImGearMetadataFormats.EXIFInterop,
-                                                                System.Convert.ToInt32(ImageGear.Formats.ImGearEXIFInterOpTagIDs.InteroperabilityIFDID) ) )
+      public ImGearEXIFInteropMetadata() : base( new ImageGear.Core.ImGearMetadataTree( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_InterOp,
+                                                                System.Convert.ToInt32(ImageGear.Formats.ImGearEXIFInterOpTagIDs.FORMAT) ) )
       {}
 
       /// <summary>
@@ -24,8 +24,8 @@ namespace ImageGear.Formats.EXIF
       public string InteroperabilityIndex
       {
          // Stored as a plain string, with none of the code-to-enum mapping the GPS properties use.
-         get { return c().a( ImageGear.Formats.ImGearEXIFInterOpTagIDs.InteroperabilityIndex ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFInterop, ImageGear.Formats.ImGearEXIFInterOpTagIDs.InteroperabilityIndex, value ); }
+         get { return MetadataTree.GetString( ImageGear.Formats.ImGearEXIFInterOpTagIDs.INTEROPERABILITYINDEX ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_InterOp, ImageGear.Formats.ImGearEXIFInterOpTagIDs.INTEROPERABILITYINDEX, value ); }
       }
 
       /// <summary>
@@ -34,8 +34,8 @@ namespace ImageGear.Formats.EXIF
       public byte[] InteroperabilityVersion
       {
          // The version is exposed as raw bytes even though its content is ASCII text.
-         get { return c().a( ImageGear.Formats.ImGearEXIFInterOpTagIDs.InteroperabilityVersion ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFInterop, ImageGear.Formats.ImGearEXIFInterOpTagIDs.InteroperabilityVersion, value ); }
+         get { return MetadataTree.GetUInt8Array( ImageGear.Formats.ImGearEXIFInterOpTagIDs.INTEROPERABILITYVERSION ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_InterOp, ImageGear.Formats.ImGearEXIFInterOpTagIDs.INTEROPERABILITYVERSION, value ); }
       }
 
       /// <summary>
@@ -43,8 +43,8 @@ namespace ImageGear.Formats.EXIF
       /// </summary>
       public string RelatedImageFileFormat
       {
-         get { return c().a( ImageGear.Formats.ImGearEXIFInterOpTagIDs.RelatedImageFileFormat ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFInterop, ImageGear.Formats.ImGearEXIFInterOpTagIDs.RelatedImageFileFormat, value ); }
+         get { return MetadataTree.GetString( ImageGear.Formats.ImGearEXIFInterOpTagIDs.RELATEDIMAGEFILEFORMAT ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_InterOp, ImageGear.Formats.ImGearEXIFInterOpTagIDs.RELATEDIMAGEFILEFORMAT, value ); }
       }
 
       /// <summary>
@@ -54,8 +54,8 @@ namespace ImageGear.Formats.EXIF
       {
          // Width is limited to the ushort range, so values above 65535 cannot be set through this
          // property.
-         get { return c().a( ImageGear.Formats.ImGearEXIFInterOpTagIDs.RelatedImageWidth ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFInterop, ImageGear.Formats.ImGearEXIFInterOpTagIDs.RelatedImageWidth, value ); }
+         get { return MetadataTree.GetUInt16( ImageGear.Formats.ImGearEXIFInterOpTagIDs.RELATEDIMAGEWIDTH ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_InterOp, ImageGear.Formats.ImGearEXIFInterOpTagIDs.RELATEDIMAGEWIDTH, value ); }
       }
 
       /// <summary>
@@ -64,8 +64,8 @@ namespace ImageGear.Formats.EXIF
       public System.Nullable<ushort> RelatedImageLength
       {
          // Height has the same ushort limit as the width.
-         get { return c().a( ImageGear.Formats.ImGearEXIFInterOpTagIDs.RelatedImageLength ); }
-         set { c().a( ImageGear.Formats.ImGearMetadataFormats.EXIFInterop, ImageGear.Formats.ImGearEXIFInterOpTagIDs.RelatedImageLength, value ); }
+         get { return MetadataTree.GetUInt16( ImageGear.Formats.ImGearEXIFInterOpTagIDs.RELATEDIMAGELENGTH ); }
+         set { MetadataTree.SetValue( ImageGear.Formats.ImGearMetadataFormats.ImGearEXIF_InterOp, ImageGear.Formats.ImGearEXIFInterOpTagIDs.RELATEDIMAGELENGTH, value ); }
       }
    }
 }

@@ -22,7 +22,7 @@ namespace ImageGear.Formats.EXIF
         /// <summary>
         /// Creates an empty ImGearEXIFMetadata object.
         /// </summary>
-        public ImGearEXIFMetadata() : base(new ImGearMetadataTree(ImGearMetadataFormats.ExifMain, Convert.ToInt32(ImGearMetadataFormats.ExifMain)))
+        public ImGearEXIFMetadata() : base(new ImGearMetadataTree(ImGearMetadataFormats.EXIF, Convert.ToInt32(ImGearMetadataFormats.EXIF)))
         {
         }
 
@@ -32,22 +32,22 @@ namespace ImageGear.Formats.EXIF
         {
             // Main-section properties read and write the main root directly. For value types,
             // Value<T> gives a nullable result, which is null when the tag is absent.
-            get { return Root.Value<uint>(ImGearTIFTagIDs.ImageWidth); }
+            get { return Root.GetUInt32(ImGearTIFTagIDs.IMAGE_WIDTH); }
             // Writes are tagged ExifMain, so these values stay in the main tree and never create
             // the private section.
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.ImageWidth, value); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.IMAGE_WIDTH, value); }
         }
 
         public uint? ImageLength
         {
-            get { return Root.Value<uint>(ImGearTIFTagIDs.ImageLength); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.ImageLength, value); }
+            get { return Root.GetUInt32(ImGearTIFTagIDs.IMAGE_HEIGHT); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.IMAGE_HEIGHT, value); }
         }
 
         public UInt16[] BitsPerSample
         {
-            get { return Root.Value<UInt16[]>(ImGearTIFTagIDs.BitsPerSample); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.BitsPerSample, value); }
+            get { return Root.GetUInt16Array(ImGearTIFTagIDs.BITS_PER_SAMPLE); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.BITS_PER_SAMPLE, value); }
         }
 
         public TIF.ImGearTIFFCompression? Compression
@@ -56,14 +56,14 @@ namespace ImageGear.Formats.EXIF
             {
                 // The value is stored as a ushort and cast to the enum without a range check. A
                 // null result stays null.
-                UInt16? value = Root.Value<UInt16>(ImGearTIFTagIDs.Compression);
+                UInt16? value = Root.GetUInt16(ImGearTIFTagIDs.COMPRESSION);
                 return value != null ? (TIF.ImGearTIFFCompression?)value.Value : null;
             }
             set
             {
                 // The enum is converted to ushort? so a null value is passed through as null
                 // rather than as zero.
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.Compression, (ushort?)value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.COMPRESSION, (ushort?)value);
             }
         }
 
@@ -71,68 +71,68 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = Root.Value<UInt16>(ImGearTIFTagIDs.PhotometricInterpretation);
+                UInt16? value = Root.GetUInt16(ImGearTIFTagIDs.PHOTO_INTERP);
                 return value != null ? (TIF.ImGearTIFFPhotoInterpretation?)value.Value : null;
             }
             set
             {
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.PhotometricInterpretation, (ushort?)value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.PHOTO_INTERP, (ushort?)value);
             }
         }
 
         public String ImageDescription
         {
-            get { return Root.Value<String>(ImGearTIFTagIDs.ImageDescription); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.ImageDescription, value); }
+            get { return Root.GetString(ImGearTIFTagIDs.DESCRIPTION); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.DESCRIPTION, value); }
         }
 
         public String Make
         {
-            get { return Root.Value<String>(ImGearTIFTagIDs.Make); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.Make, value); }
+            get { return Root.GetString(ImGearTIFTagIDs.MAKE); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.MAKE, value); }
         }
 
         public String Model
         {
-            get { return Root.Value<String>(ImGearTIFTagIDs.Model); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.Model, value); }
+            get { return Root.GetString(ImGearTIFTagIDs.MODEL); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.MODEL, value); }
         }
 
         public UInt32[] StripOffsets
         {
-            get { return Root.Value<UInt32[]>(ImGearTIFTagIDs.StripOffsets); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.StripOffsets, value); }
+            get { return Root.GetUInt32Array(ImGearTIFTagIDs.STRIP_OFFSETS); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.STRIP_OFFSETS, value); }
         }
 
         public TIF.ImGearTIFFOrientation? Orientation
         {
             get
             {
-                UInt16? value = Root.Value<UInt16>(ImGearTIFTagIDs.Orientation);
+                UInt16? value = Root.GetUInt16(ImGearTIFTagIDs.ORIENTATION);
                 return value != null ? (TIF.ImGearTIFFOrientation?)value.Value : null;
             }
             set
             {
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.Orientation, (ushort?)value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.ORIENTATION, (ushort?)value);
             }
         }
 
         public ushort? SamplesPerPixel
         {
-            get { return Root.Value<ushort>(ImGearTIFTagIDs.SamplesPerPixel); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.SamplesPerPixel, value); }
+            get { return Root.GetUInt16(ImGearTIFTagIDs.SAMPLES_PER_PIXEL); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.SAMPLES_PER_PIXEL, value); }
         }
 
         public UInt32? RowsPerStrip
         {
-            get { return Root.Value<UInt32>(ImGearTIFTagIDs.RowsPerStrip); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.RowsPerStrip, value); }
+            get { return Root.GetUInt32(ImGearTIFTagIDs.ROWS_PER_STRIP); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.ROWS_PER_STRIP, value); }
         }
 
         public UInt32[] StripByteCounts
         {
-            get { return Root.Value<UInt32[]>(ImGearTIFTagIDs.StripByteCounts); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.StripByteCounts, value); }
+            get { return Root.GetUInt32Array(ImGearTIFTagIDs.STRIP_BYTE_COUNT); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.STRIP_BYTE_COUNT, value); }
         }
 
         /// <summary>
@@ -143,11 +143,11 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return Root.Value<ImGearRationalUInt>(ImGearTIFTagIDs.XResolution);
+                return Root.GetRationalUInt(ImGearTIFTagIDs.X_RES);
             }
             set
             {
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.XResolution, value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.X_RES, value);
             }
         }
 
@@ -155,11 +155,11 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return Root.Value<ImGearRationalUInt>(ImGearTIFTagIDs.YResolution);
+                return Root.GetRationalUInt(ImGearTIFTagIDs.Y_RES);
             }
             set
             {
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.YResolution, value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.Y_RES, value);
             }
         }
 
@@ -167,12 +167,12 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = Root.Value<UInt16>(ImGearTIFTagIDs.PlanarConfig);
+                UInt16? value = Root.GetUInt16(ImGearTIFTagIDs.PLANAR_CONFIG);
                 return value != null ? (TIF.ImGearTIFFPlanarConfig?)value.Value : null;
             }
             set
             {
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.PlanarConfig, (ushort?)value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.PLANAR_CONFIG, (ushort?)value);
             }
         }
 
@@ -180,37 +180,37 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = Root.Value<UInt16>(ImGearTIFTagIDs.ResolutionUnit);
+                UInt16? value = Root.GetUInt16(ImGearTIFTagIDs.RES_UNIT);
                 return value != null ? (TIF.ImGearTIFFResolutionUnit?)value.Value : null;
             }
             set
             {
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.ResolutionUnit, (ushort?)value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.RES_UNIT, (ushort?)value);
             }
         }
 
         public ushort[] TransferFunction
         {
-            get { return Root.Value<ushort[]>(ImGearTIFTagIDs.TransferFunction); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.TransferFunction, value); }
+            get { return Root.GetUInt16Array(ImGearTIFTagIDs.TRANSFER_FUNC); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.TRANSFER_FUNC, value); }
         }
 
         public String Software
         {
-            get { return Root.Value<string>(ImGearTIFTagIDs.Software); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.Software, value); }
+            get { return Root.GetString(ImGearTIFTagIDs.SOFTWARE); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.SOFTWARE, value); }
         }
 
         public String DateTime
         {
-            get { return Root.Value<String>(ImGearTIFTagIDs.DateTime); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.DateTime, value); }
+            get { return Root.GetString(ImGearTIFTagIDs.DATE_TIME); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.DATE_TIME, value); }
         }
 
         public String Artist
         {
-            get { return Root.Value<String>(ImGearTIFTagIDs.Artist); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.Artist, value); }
+            get { return Root.GetString(ImGearTIFTagIDs.ARTIST); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.ARTIST, value); }
         }
 
         /// <summary>
@@ -219,37 +219,37 @@ namespace ImageGear.Formats.EXIF
         /// </summary>
         public ImGearRationalUInt[] WhitePoint
         {
-            get { return Root.Value<ImGearRationalUInt[]>(ImGearTIFTagIDs.WhitePoint); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.WhitePoint, value); }
+            get { return Root.GetRationalUIntArray(ImGearTIFTagIDs.WHITE_POINT); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.WHITE_POINT, value); }
         }
 
         public ImGearRationalUInt[] PrimaryChromaticities
         {
-            get { return Root.Value<ImGearRationalUInt[]>(ImGearTIFTagIDs.PrimaryChromaticities); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.PrimaryChromaticities, value); }
+            get { return Root.GetRationalUIntArray(ImGearTIFTagIDs.PRIMARY_CHROMA); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.PRIMARY_CHROMA, value); }
         }
 
         public UInt32? JPEGInterchangeFormat
         {
-            get { return Root.Value<UInt32>(ImGearTIFTagIDs.JPEGInterchangeFormat); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.JPEGInterchangeFormat, value); }
+            get { return Root.GetUInt32(ImGearTIFTagIDs.JPEG_INTERCHANGE); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.JPEG_INTERCHANGE, value); }
         }
 
         public UInt32? JPEGInterchangeFormatLength
         {
-            get { return Root.Value<UInt32>(ImGearTIFTagIDs.JPEGInterchangeFormatLength); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.JPEGInterchangeFormatLength, value); }
+            get { return Root.GetUInt32(ImGearTIFTagIDs.JPEG_INTERCHANGE_LEN); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.JPEG_INTERCHANGE_LEN, value); }
         }
 
         public ImGearRationalUInt[] YCbCrCoefficients
         {
             get
             {
-                return Root.Value<ImGearRationalUInt[]>(ImGearTIFTagIDs.YCbCrCoefficients);
+                return Root.GetRationalUIntArray(ImGearTIFTagIDs.YCBCR_COEFFICIENTS);
             }
             set
             {
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.YCbCrCoefficients, value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.YCBCR_COEFFICIENTS, value);
             }
         }
 
@@ -260,11 +260,11 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return Root.Value<ushort[]>(ImGearTIFTagIDs.YCbCrSubSampling);
+                return Root.GetUInt16Array(ImGearTIFTagIDs.YCBCR_SUBSAMPLING);
             }
             set
             {
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.YCbCrSubSampling, value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.YCBCR_SUBSAMPLING, value);
             }
         }
 
@@ -272,24 +272,24 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return Root.Value<ushort>(ImGearTIFTagIDs.YCbCrPositioning);
+                return Root.GetUInt16(ImGearTIFTagIDs.YCBCR_POS);
             }
             set
             {
-                Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.YCbCrPositioning, value);
+                Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.YCBCR_POS, value);
             }
         }
 
         public UInt32[] ReferenceBlackWhite
         {
-            get { return Root.Value<UInt32[]>(ImGearTIFTagIDs.ReferenceBlackWhite); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.ReferenceBlackWhite, value); }
+            get { return Root.GetUInt32Array(ImGearTIFTagIDs.REFERENCE_BLACK_WHITE); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.REFERENCE_BLACK_WHITE, value); }
         }
 
         public String Copyright
         {
-            get { return Root.Value<String>(ImGearTIFTagIDs.Copyright); }
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.Copyright, value); }
+            get { return Root.GetString(ImGearTIFTagIDs.COPYRIGHT); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.COPYRIGHT, value); }
         }
         #endregion
 
@@ -300,10 +300,10 @@ namespace ImageGear.Formats.EXIF
         /// </summary>
         public byte[] InterColorProfile
         {
-            get { return Root.Value<byte[]>(ImGearTIFTagIDs.InterColorProfile); }
+            get { return Root.GetUInt8Array(ImGearTIFTagIDs.ICC_PROFILE); }
             // The profile bytes are stored as given, in the main section rather than the private
             // one.
-            set { Root.SetValue(ImGearMetadataFormats.ExifMain, ImGearTIFTagIDs.InterColorProfile, value); }
+            set { Root.SetValue(ImGearMetadataFormats.EXIF, ImGearTIFTagIDs.ICC_PROFILE, value); }
         }
 
         #endregion
@@ -318,7 +318,7 @@ namespace ImageGear.Formats.EXIF
         {
             // Private-section getters return null when the private tree has not been created,
             // without touching the tree.
-            get { return EXIFRoot != null ? EXIFRoot.Value<byte[]>(ImGearEXIFTagIDs.ExifVersion) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt8Array(ImGearEXIFTagIDs.ExifVersion) : null; }
             // Private-section setters share one pattern. A non-null value creates the private tree
             // on demand. A null value never creates it, and is passed on to SetValue only when the
             // tree already exists.
@@ -327,8 +327,8 @@ namespace ImageGear.Formats.EXIF
 
         public byte[] FlashPixVersion
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<byte[]>(ImGearEXIFTagIDs.FlashPixVersion) : null; }
-            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.FlashPixVersion, value); } }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt8Array(ImGearEXIFTagIDs.FlashpixVersion) : null; }
+            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.FlashpixVersion, value); } }
         }
 
         public ImGearEXIFColorSpace? ColorSpace
@@ -338,39 +338,39 @@ namespace ImageGear.Formats.EXIF
                 // Enum-typed properties are stored as raw ushort values. The getter casts whatever
                 // number is stored without a range check, so values outside the declared members
                 // come through as undeclared enum values.
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.ColorSpace) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.IGEXIF_ColorSpace) : null;
                 return value != null ? (ImGearEXIFColorSpace?)value.Value : null;
             }
             // The enum is narrowed to ushort? before storing, so a null enum is stored as null and
             // not as zero.
-            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ColorSpace, (ushort?)value); } }
+            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.IGEXIF_ColorSpace, (ushort?)value); } }
         }
 
         public byte[] ComponentsConfiguration
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<byte[]>(ImGearEXIFTagIDs.ComponentsConfiguration) : null; }
-            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ComponentsConfiguration, value); } }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt8Array(ImGearEXIFTagIDs.IGEXIF_ComponentsConfiguration) : null; }
+            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.IGEXIF_ComponentsConfiguration, value); } }
         }
 
         public ImGearRationalUInt? CompressedBitsPerPixel
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.CompressedBitsPerPixel) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.CompressedBitsPerPixel) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.CompressedBitsPerPixel, value); } }
         }
 
         public UInt32? PixelXDimension
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<UInt32>(ImGearEXIFTagIDs.PixelXDimension) : null; }
-            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.PixelXDimension, value); } }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt32(ImGearEXIFTagIDs.IGEXIF_PixelXDimension) : null; }
+            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.IGEXIF_PixelXDimension, value); } }
         }
 
         public UInt32? PixelYDimension
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<UInt32>(ImGearEXIFTagIDs.PixelYDimension) : null; }
-            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.PixelYDimension, value); } }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt32(ImGearEXIFTagIDs.IGEXIF_PixelYDimension) : null; }
+            set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.IGEXIF_PixelYDimension, value); } }
         }
 
         /// <summary>
@@ -379,55 +379,55 @@ namespace ImageGear.Formats.EXIF
         /// </summary>
         public byte[] UserComment
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<byte[]>(ImGearEXIFTagIDs.UserComment) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt8Array(ImGearEXIFTagIDs.UserComment) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.UserComment, value); } }
         }
 
         public string RelatedSoundFile
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<String>(ImGearEXIFTagIDs.RelatedSoundFile) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetString(ImGearEXIFTagIDs.RelatedSoundFile) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.RelatedSoundFile, value); } }
         }
 
         public string DateTimeOriginal
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<String>(ImGearEXIFTagIDs.DateTimeOriginal) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetString(ImGearEXIFTagIDs.DateTimeOriginal) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.DateTimeOriginal, value); } }
         }
 
         public string DateTimeDigitized
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<String>(ImGearEXIFTagIDs.DateTimeDigitized) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetString(ImGearEXIFTagIDs.DateTimeDigitized) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.DateTimeDigitized, value); } }
         }
 
         public string SubSecTime
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<string>(ImGearEXIFTagIDs.SubSecTime) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetString(ImGearEXIFTagIDs.SubSecTime) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SubSecTime, value); } }
         }
 
         public string SubSecTimeOriginal
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<string>(ImGearEXIFTagIDs.SubSecTimeOriginal) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetString(ImGearEXIFTagIDs.SubSecTimeOriginal) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SubSecTimeOriginal, value); } }
         }
 
         public string SubSecTimeDigitized
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<string>(ImGearEXIFTagIDs.SubSecTimeDigitized) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetString(ImGearEXIFTagIDs.SubSecTimeDigitized) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SubSecTimeDigitized, value); } }
         }
 
         public ImGearRationalUInt? ExposureTime
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.ExposureTime) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.ExposureTime) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ExposureTime, value); } }
         }
 
         public ImGearRationalUInt? FNumber
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.FNumber) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.FNumber) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.FNumber, value); } }
         }
 
@@ -435,7 +435,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.ExposureProgram) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.ExposureProgram) : null;
                 return value != null ? (ImGearEXIFExposureProgram?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ExposureProgram, (ushort?)value); } }
@@ -443,7 +443,7 @@ namespace ImageGear.Formats.EXIF
 
         public string SpectralSensitivity
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<String>(ImGearEXIFTagIDs.SpectralSensitivity) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetString(ImGearEXIFTagIDs.SpectralSensitivity) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SpectralSensitivity, value); } }
         }
 
@@ -453,13 +453,13 @@ namespace ImageGear.Formats.EXIF
         /// </summary>
         public UInt16[] ISOSpeedRatings
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<UInt16[]>(ImGearEXIFTagIDs.ISOSpeedRatings) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt16Array(ImGearEXIFTagIDs.ISOSpeedRatings) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ISOSpeedRatings, value); } }
         }
 
         public byte[] OECF
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<byte[]>(ImGearEXIFTagIDs.OECF) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt8Array(ImGearEXIFTagIDs.OECF) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.OECF, value); } }
         }
 
@@ -471,7 +471,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalInt>(ImGearEXIFTagIDs.ShutterSpeedValue) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalInt(ImGearEXIFTagIDs.ShutterSpeedValue) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ShutterSpeedValue, value); } }
         }
@@ -480,7 +480,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.ApertureValue) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.ApertureValue) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ApertureValue, value); } }
         }
@@ -492,7 +492,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalInt>(ImGearEXIFTagIDs.BrightnessValue) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalInt(ImGearEXIFTagIDs.BrightnessValue) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.BrightnessValue, value); } }
         }
@@ -504,7 +504,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalInt>(ImGearEXIFTagIDs.ExposureBiasValue) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalInt(ImGearEXIFTagIDs.ExposureBiasValue) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ExposureBiasValue, value); } }
         }
@@ -513,7 +513,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.MaxApertureValue) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.MaxApertureValue) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.MaxApertureValue, value); } }
         }
@@ -522,7 +522,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.SubjectDistance) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.SubjectDistance) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SubjectDistance, value); } }
         }
@@ -531,7 +531,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.MeteringMode) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.MeteringMode) : null;
                 return value != null ? (ImGearEXIFMeteringMode?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.MeteringMode, (ushort?)value); } }
@@ -541,7 +541,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.LightSource) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.LightSource) : null;
                 return value != null ? (ImGearEXIFLightSource?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.LightSource, (ushort?)value); } }
@@ -554,7 +554,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.Flash) : null;
+                return EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.Flash) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.Flash, value); } }
         }
@@ -563,7 +563,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.FocalLength) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.FocalLength) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.FocalLength, value); } }
         }
@@ -572,7 +572,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.FlashEnergy) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.FlashEnergy) : null;
             }
             // This setter calls AddEXIFRootIfNecessary even for a null value. Assigning null here
             // can therefore create an empty private section.
@@ -581,7 +581,7 @@ namespace ImageGear.Formats.EXIF
 
         public byte[] SpatialFrequencyResponse
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<byte[]>(ImGearEXIFTagIDs.SpatialFrequencyResponse) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt8Array(ImGearEXIFTagIDs.SpatialFrequencyResponse) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SpatialFrequencyResponse, value); } }
         }
 
@@ -589,7 +589,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.FocalPlaneXResolution) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.FocalPlaneXResolution) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.FocalPlaneXResolution, value); } }
         }
@@ -598,7 +598,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.FocalPlaneYResolution) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.FocalPlaneYResolution) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.FocalPlaneYResolution, value); } }
         }
@@ -607,7 +607,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.FocalPlaneResolutionUnit) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.FocalPlaneResolutionUnit) : null;
                 return value != null ? (TIF.ImGearTIFFResolutionUnit?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.FocalPlaneResolutionUnit, (ushort?)value); } }
@@ -615,7 +615,7 @@ namespace ImageGear.Formats.EXIF
 
         public ushort[] SubjectLocation
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<ushort[]>(ImGearEXIFTagIDs.SubjectLocation) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt16Array(ImGearEXIFTagIDs.SubjectLocation) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SubjectLocation, value); } }
         }
 
@@ -623,7 +623,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.ExposureIndex) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.ExposureIndex) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ExposureIndex, value); } }
         }
@@ -632,7 +632,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.SensingMethod) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.SensingMethod) : null;
                 return value != null ? (ImGearEXIFSensingMethod?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SensingMethod, (ushort?)value); } }
@@ -648,7 +648,7 @@ namespace ImageGear.Formats.EXIF
             {
                 // FileSource is stored as a single byte rather than a ushort. Reading it with
                 // another width would not match the stored value.
-                byte? value = EXIFRoot != null ? EXIFRoot.Value<byte>(ImGearEXIFTagIDs.FileSource) : null;
+                byte? value = EXIFRoot != null ? EXIFRoot.GetUInt8(ImGearEXIFTagIDs.FileSource) : null;
                 return value != null ? (ImGearEXIFFileSource?)value.Value : null;
             }
             // The enum is cast to byte? to keep the stored type consistent with the getter.
@@ -660,7 +660,7 @@ namespace ImageGear.Formats.EXIF
             get
             {
                 // SceneType is also stored as a byte, like FileSource.
-                byte? value = EXIFRoot != null ? EXIFRoot.Value<byte>(ImGearEXIFTagIDs.SceneType) : null;
+                byte? value = EXIFRoot != null ? EXIFRoot.GetUInt8(ImGearEXIFTagIDs.SceneType) : null;
                 return value != null ? (ImGearEXIFSceneType?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SceneType, (byte?)value); } }
@@ -668,13 +668,13 @@ namespace ImageGear.Formats.EXIF
 
         public byte[] CFAPattern
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<byte[]>(ImGearEXIFTagIDs.CFAPattern) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt8Array(ImGearEXIFTagIDs.CFAPattern) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.CFAPattern, value); } }
         }
 
         public ushort[] SubjectArea
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<ushort[]>(ImGearEXIFTagIDs.SubjectArea) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt16Array(ImGearEXIFTagIDs.SubjectArea) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SubjectArea, value); } }
         }
 
@@ -682,7 +682,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.CustomRendered) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.CustomRendered) : null;
                 return value != null ? (ImGearEXIFCustomRendered?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.CustomRendered, (ushort?)value); } }
@@ -692,7 +692,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.ExposureMode) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.ExposureMode) : null;
                 return value != null ? (ImGearEXIFExposureMode?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.ExposureMode, (ushort?)value); } }
@@ -702,7 +702,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.WhiteBalance) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.WhiteBalance) : null;
                 return value != null ? (ImGearEXIFWhiteBalanceMode?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.WhiteBalance, (ushort?)value); } }
@@ -712,7 +712,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<ImGearRationalUInt>(ImGearEXIFTagIDs.DigitalZoomRatio) : null;
+                return EXIFRoot != null ? EXIFRoot.GetRationalUInt(ImGearEXIFTagIDs.DigitalZoomRatio) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.DigitalZoomRatio, value); } }
         }
@@ -721,7 +721,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.FocalLengthIn35mmFilm) : null;
+                return EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.FocalLengthIn35mmFilm) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.FocalLengthIn35mmFilm, value); } }
         }
@@ -733,7 +733,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                return EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.SceneCaptureType) : null;
+                return EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.SceneCaptureType) : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SceneCaptureType, value); } }
         }
@@ -742,7 +742,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.GainControl) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.GainControl) : null;
                 return value != null ? (ImGearEXIFGainControl?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.GainControl, (ushort?)value); } }
@@ -752,7 +752,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.Contrast) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.Contrast) : null;
                 return value != null ? (ImGearEXIFContrastMode?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.Contrast, (ushort?)value); } }
@@ -762,7 +762,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.Saturation) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.Saturation) : null;
                 return value != null ? (ImGearEXIFSaturationMode?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.Saturation, (ushort?)value); } }
@@ -772,7 +772,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.Sharpness) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.Sharpness) : null;
                 return value != null ? (ImGearEXIFSharpnessMode?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.Sharpness, (ushort?)value); } }
@@ -780,7 +780,7 @@ namespace ImageGear.Formats.EXIF
 
         public byte[] DeviceSettingDescription
         {
-            get { return EXIFRoot != null ? EXIFRoot.Value<byte[]>(ImGearEXIFTagIDs.DeviceSettingDescription) : null; }
+            get { return EXIFRoot != null ? EXIFRoot.GetUInt8Array(ImGearEXIFTagIDs.DeviceSettingDescription) : null; }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.DeviceSettingDescription, value); } }
         }
 
@@ -788,7 +788,7 @@ namespace ImageGear.Formats.EXIF
         {
             get
             {
-                UInt16? value = EXIFRoot != null ? EXIFRoot.Value<UInt16>(ImGearEXIFTagIDs.SubjectDistanceRange) : null;
+                UInt16? value = EXIFRoot != null ? EXIFRoot.GetUInt16(ImGearEXIFTagIDs.SubjectDistanceRange) : null;
                 return value != null ? (ImGearEXIFSubjectDistanceRange?)value.Value : null;
             }
             set { if (value != null) AddEXIFRootIfNecessary(); if (EXIFRoot != null) { EXIFRoot.SetValue(ImGearMetadataFormats.ExifPrivate, ImGearEXIFTagIDs.SubjectDistanceRange, (ushort?)value); } }
@@ -804,15 +804,15 @@ namespace ImageGear.Formats.EXIF
                 // The GPS section is a child tree of the main root, found by GPSRootId cast to the
                 // GPS tag enum type. A missing child makes this property return null rather than
                 // create an empty section.
-                ImGearMetadataTree tree = Root.Children.Value<ImGearMetadataTree>((ImGearEXIFGPSTagIDs)GPSRootId);
+                ImGearMetadataTree tree = Root.Children.GetTree((ImGearEXIFGPSTagIDs)GPSRootId);
                 if (tree != null)
                 {
                     // The wrapper is cached in tree.Value, so repeated reads return the same
                     // ImGearEXIFGPSMetadata instance. It is rebuilt only when the slot is empty or
                     // holds an object of another type.
-                    if (tree.Value == null || (!(tree.Value is ImGearEXIFGPSMetadata)))
-                        tree.Value = new ImGearEXIFGPSMetadata(tree);
-                    return tree.Value as ImGearEXIFGPSMetadata;
+                    if (tree.ExtraData == null || (!(tree.ExtraData is ImGearEXIFGPSMetadata)))
+                        tree.ExtraData = new ImGearEXIFGPSMetadata(tree);
+                    return tree.ExtraData as ImGearEXIFGPSMetadata;
                 }
                 return null;
             }
@@ -822,7 +822,7 @@ namespace ImageGear.Formats.EXIF
                 // at most one GPS section. Assigning null therefore just deletes the section.
                 Root.Children.Remove(GPSRootId);
                 if (value != null)
-                    Root.Children.AddOrdered(value.InternalTree);
+                    Root.Children.AddOrdered(value.MetadataTree);
             }
         }
 
@@ -843,14 +843,14 @@ namespace ImageGear.Formats.EXIF
                 if (EXIFRoot == null) return null;
                 // The lookup id is InteropRootId cast to the interoperability tag enum type, in
                 // the same way the GPS lookup uses its own enum.
-                ImGearMetadataTree tree = EXIFRoot.Children.Value<ImGearMetadataTree>((ImGearEXIFInterOpTagIDs)InteropRootId);
+                ImGearMetadataTree tree = EXIFRoot.Children.GetTree((ImGearEXIFInterOpTagIDs)InteropRootId);
                 if (tree != null)
                 {
                     // The wrapper is cached in tree.Value in the same way as for GPS, so reads
                     // hand back one shared instance.
-                    if (tree.Value == null || (!(tree.Value is ImGearEXIFInteropMetadata)))
-                        tree.Value = new ImGearEXIFInteropMetadata(tree);
-                    return tree.Value as ImGearEXIFInteropMetadata;
+                    if (tree.ExtraData == null || (!(tree.ExtraData is ImGearEXIFInteropMetadata)))
+                        tree.ExtraData = new ImGearEXIFInteropMetadata(tree);
+                    return tree.ExtraData as ImGearEXIFInteropMetadata;
                 }
                 return null;
             }
@@ -867,7 +867,7 @@ namespace ImageGear.Formats.EXIF
                     AddEXIFRootIfNecessary();
                     // Because the old child was removed first, at most one interoperability
                     // section is kept.
-                    EXIFRoot.Children.AddOrdered(value.InternalTree);
+                    EXIFRoot.Children.AddOrdered(value.MetadataTree);
                 }
             }
         }
@@ -886,7 +886,7 @@ namespace ImageGear.Formats.EXIF
         {
             // The private EXIF section is looked up on each access, by ExifRootId cast to the EXIF
             // tag enum type. It is null until something creates it.
-            get { return Root.Children.Value<ImGearMetadataTree>((ImGearEXIFTagIDs)ExifRootId); }
+            get { return Root.Children.GetTree((ImGearEXIFTagIDs)ExifRootId); }
         }
 
         private void AddEXIFRootIfNecessary()

@@ -36,7 +36,7 @@ namespace ImageGear.Formats.IPTC
 				if ((tree != null)) {
 					// A dataset that is missing or empty reads as null. Only the first stored
 					// value is returned.
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ModelVersion)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ModelVersion)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -49,7 +49,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ModelVersion), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ModelVersion), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -78,7 +78,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.Destination), value);
+					tree.SetStrings(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.Destination), value);
 				}
 			}
 		}
@@ -95,7 +95,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					System.Nullable<ushort> v = this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.FileFormat)));
+					System.Nullable<ushort> v = this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.FileFormat)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCFileFormatID>);
 					}
@@ -114,7 +114,7 @@ namespace ImageGear.Formats.IPTC
 					// The enum goes through int to ushort under unchecked narrowing, so a member
 					// above 65535 would keep only its low 16 bits. Null passes through the lifted
 					// conversion as null.
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.FileFormat), this.ToUShortArray((System.Nullable<ushort>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.FileFormat), this.ToUShortArray((System.Nullable<ushort>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -131,7 +131,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.FileFormatVersion)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.FileFormatVersion)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -141,7 +141,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.FileFormatVersion), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.FileFormatVersion), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -168,7 +168,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ServiceIdentifier), value);
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ServiceIdentifier), value);
 				}
 			}
 		}
@@ -195,7 +195,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.EnvelopeNumber), value);
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.EnvelopeNumber), value);
 				}
 			}
 		}
@@ -222,7 +222,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ProductID), value);
+					tree.SetStrings(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ProductID), value);
 				}
 			}
 		}
@@ -249,7 +249,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.EnvelopePriority), value);
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.EnvelopePriority), value);
 				}
 			}
 		}
@@ -276,7 +276,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.DateSent), value);
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.DateSent), value);
 				}
 			}
 		}
@@ -303,7 +303,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.TimeSent), value);
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.TimeSent), value);
 				}
 			}
 		}
@@ -330,7 +330,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.CodedCharacterSet), value);
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.CodedCharacterSet), value);
 				}
 			}
 		}
@@ -361,7 +361,7 @@ namespace ImageGear.Formats.IPTC
 				if ((tree != null)) {
 					// A null value becomes a null string, so setting null on an existing record
 					// clears the dataset through SetValue.
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.UNO), this.UNOToString(value));
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.UNO), this.UNOToString(value));
 				}
 			}
 		}
@@ -378,7 +378,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ARMIdentifier)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ARMIdentifier)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -388,7 +388,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ARMIdentifier), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ARMIdentifier), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -405,7 +405,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ARMVersion)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ARMVersion)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -415,7 +415,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(1);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCEnvelope, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ARMVersion), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcEnvelopeMetadata, (System.Enum)(ImGearIPTCRecord1EnvDatasetTags.ARMVersion), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -435,7 +435,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord2AppDatasetTags.Record2Version)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord2AppDatasetTags.Record2Version)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -445,7 +445,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Record2Version), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Record2Version), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -472,7 +472,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectTypeReference), this.ObjectTypeReferenceToString(value));
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectTypeReference), this.ObjectTypeReferenceToString(value));
 				}
 			}
 		}
@@ -501,7 +501,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectAttributeReference), this.ObjectAttributeReferencesToStrings(value));
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectAttributeReference), this.ObjectAttributeReferencesToStrings(value));
 				}
 			}
 		}
@@ -528,7 +528,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectName), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectName), value);
 				}
 			}
 		}
@@ -555,7 +555,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.EditStatus), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.EditStatus), value);
 				}
 			}
 		}
@@ -582,7 +582,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.EditorialUpdate), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.EditorialUpdate), value);
 				}
 			}
 		}
@@ -609,7 +609,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Urgency), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Urgency), value);
 				}
 			}
 		}
@@ -636,7 +636,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.SubjectReference), this.SubjectReferencesToStrings(value));
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.SubjectReference), this.SubjectReferencesToStrings(value));
 				}
 			}
 		}
@@ -663,7 +663,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Category), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Category), value);
 				}
 			}
 		}
@@ -690,7 +690,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.SupplementalCategory), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.SupplementalCategory), value);
 				}
 			}
 		}
@@ -717,7 +717,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.FixtureIdentifier), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.FixtureIdentifier), value);
 				}
 			}
 		}
@@ -744,7 +744,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Keywords), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Keywords), value);
 				}
 			}
 		}
@@ -771,7 +771,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ContentLocationCode), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ContentLocationCode), value);
 				}
 			}
 		}
@@ -798,7 +798,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ContentLocationName), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ContentLocationName), value);
 				}
 			}
 		}
@@ -825,7 +825,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReleaseDate), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReleaseDate), value);
 				}
 			}
 		}
@@ -852,7 +852,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReleaseTime), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReleaseTime), value);
 				}
 			}
 		}
@@ -879,7 +879,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ExpirationDate), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ExpirationDate), value);
 				}
 			}
 		}
@@ -906,7 +906,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ExpirationTime), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ExpirationTime), value);
 				}
 			}
 		}
@@ -933,7 +933,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.SpecialInstructions), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.SpecialInstructions), value);
 				}
 			}
 		}
@@ -962,7 +962,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ActionAdvised), this.ActionAdvisedToString(value));
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ActionAdvised), this.ActionAdvisedToString(value));
 				}
 			}
 		}
@@ -989,7 +989,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReferenceService), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReferenceService), value);
 				}
 			}
 		}
@@ -1016,7 +1016,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReferenceDate), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReferenceDate), value);
 				}
 			}
 		}
@@ -1043,7 +1043,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReferenceNumber), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ReferenceNumber), value);
 				}
 			}
 		}
@@ -1070,7 +1070,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.DateCreated), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.DateCreated), value);
 				}
 			}
 		}
@@ -1097,7 +1097,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.TimeCreated), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.TimeCreated), value);
 				}
 			}
 		}
@@ -1124,7 +1124,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.DigitalCreationDate), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.DigitalCreationDate), value);
 				}
 			}
 		}
@@ -1151,7 +1151,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.DigitalCreationTime), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.DigitalCreationTime), value);
 				}
 			}
 		}
@@ -1178,7 +1178,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.OriginatingProgram), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.OriginatingProgram), value);
 				}
 			}
 		}
@@ -1205,7 +1205,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ProgramVersion), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ProgramVersion), value);
 				}
 			}
 		}
@@ -1234,7 +1234,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectCycle), this.ObjectCycleToString(value));
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectCycle), this.ObjectCycleToString(value));
 				}
 			}
 		}
@@ -1261,7 +1261,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ByLine), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ByLine), value);
 				}
 			}
 		}
@@ -1288,7 +1288,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ByLineTitle), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ByLineTitle), value);
 				}
 			}
 		}
@@ -1315,7 +1315,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.City), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.City), value);
 				}
 			}
 		}
@@ -1342,7 +1342,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Sublocation), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Sublocation), value);
 				}
 			}
 		}
@@ -1369,7 +1369,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ProvinceState), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ProvinceState), value);
 				}
 			}
 		}
@@ -1396,7 +1396,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.CountryPrimaryLocationCode), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.CountryPrimaryLocationCode), value);
 				}
 			}
 		}
@@ -1423,7 +1423,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.CountryPrimaryLocationName), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.CountryPrimaryLocationName), value);
 				}
 			}
 		}
@@ -1450,7 +1450,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.OriginalTransmissionReference), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.OriginalTransmissionReference), value);
 				}
 			}
 		}
@@ -1477,7 +1477,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Headline), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Headline), value);
 				}
 			}
 		}
@@ -1504,7 +1504,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Credit), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Credit), value);
 				}
 			}
 		}
@@ -1531,7 +1531,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Source), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Source), value);
 				}
 			}
 		}
@@ -1558,7 +1558,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.CopyrightNotice), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.CopyrightNotice), value);
 				}
 			}
 		}
@@ -1585,7 +1585,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Contact), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Contact), value);
 				}
 			}
 		}
@@ -1612,7 +1612,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Caption_Abstract), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Caption_Abstract), value);
 				}
 			}
 		}
@@ -1639,7 +1639,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValues(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Writer_Editor), value);
+					tree.SetStrings(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.Writer_Editor), value);
 				}
 			}
 		}
@@ -1656,7 +1656,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					return tree.GetBytes((System.Enum)(ImGearIPTCRecord2AppDatasetTags.RasterizedCaption));
+					return tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord2AppDatasetTags.RasterizedCaption));
 				}
 				return null;
 			}
@@ -1666,7 +1666,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.RasterizedCaption), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.RasterizedCaption), value);
 				}
 			}
 		}
@@ -1694,7 +1694,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ImageType), this.ImageTypeToString(value));
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ImageType), this.ImageTypeToString(value));
 				}
 			}
 		}
@@ -1721,7 +1721,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ImageOrientation), this.ImageOrientationToString(value));
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ImageOrientation), this.ImageOrientationToString(value));
 				}
 			}
 		}
@@ -1748,7 +1748,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.LanguageIdentifier), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.LanguageIdentifier), value);
 				}
 			}
 		}
@@ -1775,7 +1775,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioType), this.AudioTypeToString(value));
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioType), this.AudioTypeToString(value));
 				}
 			}
 		}
@@ -1802,7 +1802,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioSamplingRate), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioSamplingRate), value);
 				}
 			}
 		}
@@ -1829,7 +1829,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioSamplingResolution), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioSamplingResolution), value);
 				}
 			}
 		}
@@ -1856,7 +1856,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioDuration), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioDuration), value);
 				}
 			}
 		}
@@ -1883,7 +1883,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioOutcue), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.AudioOutcue), value);
 				}
 			}
 		}
@@ -1901,7 +1901,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
 					// The same unvalidated ushort-to-enum cast as FileFormat, applied to record 2.
-					System.Nullable<ushort> v = this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewFileFormat)));
+					System.Nullable<ushort> v = this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewFileFormat)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCFileFormatID>);
 					}
@@ -1915,7 +1915,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewFileFormat), this.ToUShortArray((System.Nullable<ushort>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewFileFormat), this.ToUShortArray((System.Nullable<ushort>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -1932,7 +1932,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewFileFormatVersion)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewFileFormatVersion)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -1942,7 +1942,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewFileFormatVersion), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewFileFormatVersion), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -1959,7 +1959,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					return tree.GetBytes((System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewData));
+					return tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewData));
 				}
 				return null;
 			}
@@ -1969,7 +1969,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(2);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCApplication, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewData), value);
+					tree.SetValue(ImGearMetadataFormats.ImGearIPTC_APPLICATION, (System.Enum)(ImGearIPTCRecord2AppDatasetTags.ObjectDataPreviewData), value);
 				}
 			}
 		}
@@ -1989,7 +1989,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.Record3Version)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.Record3Version)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -1999,7 +1999,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.Record3Version), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.Record3Version), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -2018,7 +2018,7 @@ namespace ImageGear.Formats.IPTC
 				if ((tree != null)) {
 					// This getter can throw a FormatException when the fixed numeric fields of the
 					// stored bytes are not digits.
-					return this.BytesToPictureNumber(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PictureNumber)));
+					return this.BytesToPictureNumber(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PictureNumber)));
 				}
 				return default(System.Nullable<ImGearIPTCPictureNumber>);
 			}
@@ -2028,7 +2028,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PictureNumber), this.PictureNumberToBytes(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PictureNumber), this.PictureNumberToBytes(value));
 				}
 			}
 		}
@@ -2045,7 +2045,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelsPerLine)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelsPerLine)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -2055,7 +2055,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelsPerLine), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelsPerLine), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -2072,7 +2072,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfLines)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfLines)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -2082,7 +2082,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfLines), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfLines), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -2099,7 +2099,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelSizeInScanningDirection)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelSizeInScanningDirection)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -2109,7 +2109,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelSizeInScanningDirection), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelSizeInScanningDirection), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -2126,7 +2126,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelSizePerpendicularToScanningDirection)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelSizePerpendicularToScanningDirection)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -2136,7 +2136,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelSizePerpendicularToScanningDirection), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.PixelSizePerpendicularToScanningDirection), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -2154,7 +2154,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
 					// This dataset is stored as a single byte, and only the first byte is read.
-					System.Nullable<byte> v = this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.SupplementType)));
+					System.Nullable<byte> v = this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.SupplementType)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCSupplementType>);
 					}
@@ -2170,7 +2170,7 @@ namespace ImageGear.Formats.IPTC
 				if ((tree != null)) {
 					// The enum is narrowed through int to byte, so members above 255 keep only
 					// their low 8 bits.
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.SupplementType), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.SupplementType), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -2189,7 +2189,7 @@ namespace ImageGear.Formats.IPTC
 				if ((tree != null)) {
 					// Only byte pairs on the supported list decode. Any other pair reads as null
 					// even though bytes are stored.
-					return this.BytesToColourRepresentation(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourRepresentation)));
+					return this.BytesToColourRepresentation(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourRepresentation)));
 				}
 				return default(System.Nullable<ImGearIPTCColourRepresentation>);
 			}
@@ -2199,7 +2199,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourRepresentation), this.ColourRepresentationToBytes(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourRepresentation), this.ColourRepresentationToBytes(value));
 				}
 			}
 		}
@@ -2216,7 +2216,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					System.Nullable<byte> v = this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.InterchangeColourSpace)));
+					System.Nullable<byte> v = this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.InterchangeColourSpace)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCInterchangeColourSpace>);
 					}
@@ -2230,7 +2230,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.InterchangeColourSpace), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.InterchangeColourSpace), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -2247,7 +2247,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourSequence));
+					return tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourSequence));
 				}
 				return null;
 			}
@@ -2257,7 +2257,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourSequence), value);
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourSequence), value);
 				}
 			}
 		}
@@ -2274,7 +2274,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ICCInputColourProfile));
+					return tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ICCInputColourProfile));
 				}
 				return null;
 			}
@@ -2284,7 +2284,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ICCInputColourProfile), value);
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ICCInputColourProfile), value);
 				}
 			}
 		}
@@ -2301,7 +2301,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourCalibrationMatrixTable));
+					return tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourCalibrationMatrixTable));
 				}
 				return null;
 			}
@@ -2311,7 +2311,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourCalibrationMatrixTable), value);
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourCalibrationMatrixTable), value);
 				}
 			}
 		}
@@ -2328,7 +2328,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.LookupTable));
+					return tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.LookupTable));
 				}
 				return null;
 			}
@@ -2338,7 +2338,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.LookupTable), value);
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.LookupTable), value);
 				}
 			}
 		}
@@ -2355,7 +2355,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfIndexEntries)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfIndexEntries)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -2365,7 +2365,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfIndexEntries), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfIndexEntries), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -2382,7 +2382,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourPalette));
+					return tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourPalette));
 				}
 				return null;
 			}
@@ -2392,7 +2392,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourPalette), value);
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ColourPalette), value);
 				}
 			}
 		}
@@ -2409,7 +2409,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfBitsPerSample)));
+					return this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfBitsPerSample)));
 				}
 				return default(System.Nullable<byte>);
 			}
@@ -2419,7 +2419,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfBitsPerSample), this.ToByteArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.NumberOfBitsPerSample), this.ToByteArray(value));
 				}
 			}
 		}
@@ -2436,7 +2436,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					System.Nullable<byte> v = this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.SamplingStructure)));
+					System.Nullable<byte> v = this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.SamplingStructure)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCSamplingStructure>);
 					}
@@ -2450,7 +2450,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.SamplingStructure), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.SamplingStructure), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -2467,7 +2467,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					System.Nullable<byte> v = this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ScanningDirection)));
+					System.Nullable<byte> v = this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ScanningDirection)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCScanningDirection>);
 					}
@@ -2481,7 +2481,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ScanningDirection), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ScanningDirection), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -2498,7 +2498,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					System.Nullable<byte> v = this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ImageRotation)));
+					System.Nullable<byte> v = this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ImageRotation)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCImageRotation>);
 					}
@@ -2512,7 +2512,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ImageRotation), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ImageRotation), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -2530,7 +2530,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
 					// The stored value must be exactly four bytes, or it reads as null.
-					System.Nullable<uint> v = this.BytesToCompressionMethod(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.DataCompressionMethod)));
+					System.Nullable<uint> v = this.BytesToCompressionMethod(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.DataCompressionMethod)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCDataCompressionMethod>);
 					}
@@ -2546,7 +2546,7 @@ namespace ImageGear.Formats.IPTC
 				if ((tree != null)) {
 					// The enum goes through int to uint, so a negative member would wrap to a
 					// large unsigned value.
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.DataCompressionMethod), this.CompressionMethodToBytes((System.Nullable<uint>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.DataCompressionMethod), this.CompressionMethodToBytes((System.Nullable<uint>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -2563,7 +2563,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					System.Nullable<byte> v = this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.QuantisationMethod)));
+					System.Nullable<byte> v = this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.QuantisationMethod)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCQuantisationMethod>);
 					}
@@ -2577,7 +2577,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.QuantisationMethod), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.QuantisationMethod), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -2594,7 +2594,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.EndPoints));
+					return tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.EndPoints));
 				}
 				return null;
 			}
@@ -2604,7 +2604,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.EndPoints), value);
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.EndPoints), value);
 				}
 			}
 		}
@@ -2621,7 +2621,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					System.Nullable<byte> v = this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ExcursionTolerance)));
+					System.Nullable<byte> v = this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ExcursionTolerance)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCExcursionTolerance>);
 					}
@@ -2635,7 +2635,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ExcursionTolerance), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.ExcursionTolerance), this.ToByteArray((System.Nullable<byte>)((System.Nullable<int>)(value))));
 				}
 			}
 		}
@@ -2652,7 +2652,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.BitsPerComponent)));
+					return this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.BitsPerComponent)));
 				}
 				return default(System.Nullable<byte>);
 			}
@@ -2662,7 +2662,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.BitsPerComponent), this.ToByteArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.BitsPerComponent), this.ToByteArray(value));
 				}
 			}
 		}
@@ -2679,7 +2679,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.MaximumDensityRange)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.MaximumDensityRange)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -2689,7 +2689,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.MaximumDensityRange), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.MaximumDensityRange), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -2706,7 +2706,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					return this.FirstUShort(tree.GetUShorts((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.GammaCompensatedValue)));
+					return this.FirstUShort(tree.GetUInt16Array((System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.GammaCompensatedValue)));
 				}
 				return default(System.Nullable<ushort>);
 			}
@@ -2716,7 +2716,7 @@ namespace ImageGear.Formats.IPTC
 				}
 				ImGearMetadataTree tree = this.GetRecord(3);
 				if ((tree != null)) {
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.GammaCompensatedValue), this.ToUShortArray(value));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord3PhotoDatasetTags.GammaCompensatedValue), this.ToUShortArray(value));
 				}
 			}
 		}
@@ -2736,7 +2736,7 @@ namespace ImageGear.Formats.IPTC
 			get {
 				ImGearMetadataTree tree = this.GetRecord(7);
 				if ((tree != null)) {
-					System.Nullable<byte> v = this.FirstByte(tree.GetBytes((System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.SizeMode)));
+					System.Nullable<byte> v = this.FirstByte(tree.GetUInt8Array((System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.SizeMode)));
 					if (!v.HasValue) {
 						return default(System.Nullable<ImGearIPTCSizeMode>);
 					}
@@ -2771,7 +2771,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(7);
 				System.Nullable<uint> v;
 				if ((tree != null)) {
-					v = this.FirstUInt(tree.GetUInts((System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaxSubfileSize)));
+					v = this.FirstUInt(tree.GetUInt32Array((System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaxSubfileSize)));
 				} else {
 					v = default(System.Nullable<uint>);
 				}
@@ -2790,7 +2790,7 @@ namespace ImageGear.Formats.IPTC
 					// The ulong is narrowed to uint before storage. Only values up to 4294967295
 					// survive, and larger ones keep their low 32 bits; for example, 4294967296 is
 					// stored as 0.
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaxSubfileSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaxSubfileSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
 				}
 			}
 		}
@@ -2808,7 +2808,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(7);
 				System.Nullable<uint> v;
 				if ((tree != null)) {
-					v = this.FirstUInt(tree.GetUInts((System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.ObjectDataSizeAnnounced)));
+					v = this.FirstUInt(tree.GetUInt32Array((System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.ObjectDataSizeAnnounced)));
 				} else {
 					v = default(System.Nullable<uint>);
 				}
@@ -2824,7 +2824,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(7);
 				if ((tree != null)) {
 					// The same uint narrowing as MaxSubfileSize.
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.ObjectDataSizeAnnounced), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.ObjectDataSizeAnnounced), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
 				}
 			}
 		}
@@ -2842,7 +2842,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(7);
 				System.Nullable<uint> v;
 				if ((tree != null)) {
-					v = this.FirstUInt(tree.GetUInts((System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaximumObjectDataSize)));
+					v = this.FirstUInt(tree.GetUInt32Array((System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaximumObjectDataSize)));
 				} else {
 					v = default(System.Nullable<uint>);
 				}
@@ -2858,7 +2858,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(7);
 				if ((tree != null)) {
 					// The same uint narrowing as MaxSubfileSize.
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaximumObjectDataSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaximumObjectDataSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
 				}
 			}
 		}
@@ -2881,7 +2881,7 @@ namespace ImageGear.Formats.IPTC
 				if ((tree != null)) {
 					// This value lives in record 9, not 7, and uses the same uint storage and
 					// widening as the record 7 sizes.
-					v = this.FirstUInt(tree.GetUInts((System.Enum)(ImGearIPTCRecord9PostObjDatasetTags.ConfirmedObjectDataSize)));
+					v = this.FirstUInt(tree.GetUInt32Array((System.Enum)(ImGearIPTCRecord9PostObjDatasetTags.ConfirmedObjectDataSize)));
 				} else {
 					v = default(System.Nullable<uint>);
 				}
@@ -2898,7 +2898,7 @@ namespace ImageGear.Formats.IPTC
 				if ((tree != null)) {
 					// The same uint narrowing as MaxSubfileSize: values above 4294967295 keep only
 					// their low 32 bits.
-					tree.SetValue(ImGearMetadataFormats.IPTCPhoto, (System.Enum)(ImGearIPTCRecord9PostObjDatasetTags.ConfirmedObjectDataSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord9PostObjDatasetTags.ConfirmedObjectDataSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
 				}
 			}
 		}
@@ -2913,7 +2913,7 @@ namespace ImageGear.Formats.IPTC
 		{
 			// Looks up a record subtree by its record number among the root's direct children. It
 			// returns null when that record has not been created.
-			return base.GetTree().Children.FindTree(datasetID);
+			return base.MetadataTree.Children.GetTree(datasetID);
 		}
 		// Tries to get reference if the child with the specified ID and then tries to insert
 		// the child if the first step is not successfull
@@ -2924,7 +2924,7 @@ namespace ImageGear.Formats.IPTC
 			if (this.GetRecord(datasetID) == null) {
 				// New records are tagged IPTCRecord with the record number as their ID. This
 				// matches what GetRecord searches for.
-				base.GetTree().Children.Add(new ImGearMetadataTree(ImGearMetadataFormats.IPTCRecord, datasetID));
+				base.MetadataTree.Children.Add(new ImGearMetadataTree(ImGearMetadataFormats.ImGearIPTC_RECORD, datasetID));
 			}
 		}
 		// Helper method for converting from a string to an ImGearIPTCUNO
@@ -3356,7 +3356,7 @@ namespace ImageGear.Formats.IPTC
 			if ((pictureNumber.Length < 16)) {
 				return default(System.Nullable<ImGearIPTCPictureNumber>);
 			}
-			string converted = ImGearUtility.BinaryToString(pictureNumber);
+			string converted = App.Metadata.TextCodec.GetString(pictureNumber);
 			// Convert.ToInt32 throws a FormatException if the device or number field is not
 			// numeric. It does not return null.
 			return new System.Nullable<ImGearIPTCPictureNumber>(new ImGearIPTCPictureNumber() {DeviceIdentifier = Convert.ToInt32(converted.Substring(0, 6)), DateIdentifier = (string)(converted.Substring(6, 8)), NumericIdentifier = Convert.ToInt32(converted.Substring(14, 2))});
@@ -3372,7 +3372,7 @@ namespace ImageGear.Formats.IPTC
 				// DateIdentifier is exactly 8 characters and NumericIdentifier is between 0 and
 				// 99. Otherwise the fixed offsets used on read no longer line up.
 				string converted = (pictureNumber.Value.DeviceIdentifier.ToString("D6") + pictureNumber.Value.DateIdentifier) + pictureNumber.Value.NumericIdentifier.ToString("D2");
-				return ImGearUtility.StringToBinary(converted);
+				return App.Metadata.TextCodec.GetDefaultBytes(converted);
 			}
 			return null;
 		}
@@ -3530,7 +3530,7 @@ namespace ImageGear.Formats.IPTC
 		{
 			if (((value != null)
 						&& (value.Length == 4))) {
-				return new System.Nullable<uint>((uint)(ImGearUtility.BinaryTo(value, 0, IGByteOrder.LittleEndian)));
+				return new System.Nullable<uint>((uint)(App.Metadata.ByteConverter.ReadInt32(value, 0, IGByteOrder.LITTLE_ENDIAN)));
 			}
 			return default(System.Nullable<uint>);
 		}
@@ -3575,7 +3575,7 @@ namespace ImageGear.Formats.IPTC
 			// layout BytesToCompressionMethod reads back.
 			if (value.HasValue) {
 				byte[] result = new byte[4];
-				ImGearUtility.BinaryTo(value.Value, result, 0, IGByteOrder.LittleEndian);
+				App.Metadata.ByteConverter.WriteInt32((int)value.Value, result, 0, IGByteOrder.LITTLE_ENDIAN);
 				return result;
 			}
 			return null;

@@ -1,6 +1,6 @@
 namespace ImageGear.Formats.MetadataFilters
 {
-   internal class ImGearEXIFMetadataFilter : global::b.ec
+   internal class ImGearEXIFMetadataFilter : App.Metadata.IMetadataAccessor
    {
       //
       // Gets the accessor for the given head of the metadata tree.
@@ -11,14 +11,14 @@ namespace ImageGear.Formats.MetadataFilters
          if ( head.Child == null )
             return null;
 
-         ImageGear.Core.ImGearMetadataTree tree = global::a.__n4e07408562bedb8b60ce05c1.c( head );
+         ImageGear.Core.ImGearMetadataTree tree = App.Core.ExifMetadataHandler.GetExifTree( head );
          if ( tree != null)
          {
             // The accessor is cached on the tree and replaced when it is missing or of another
             // type. Later calls then return the same instance.
-            if ( tree.a == null || !( tree.a is ImageGear.Formats.EXIF.ImGearEXIFMetadata ) )
-               tree.a = new ImageGear.Formats.EXIF.ImGearEXIFMetadata( tree );
-            return ( tree.a as ImageGear.Formats.EXIF.ImGearEXIFMetadata );
+            if ( tree.ExtraData == null || !( tree.ExtraData is ImageGear.Formats.EXIF.ImGearEXIFMetadata ) )
+               tree.ExtraData = new ImageGear.Formats.EXIF.ImGearEXIFMetadata( tree );
+            return ( tree.ExtraData as ImageGear.Formats.EXIF.ImGearEXIFMetadata );
          }
          
          return null; 
@@ -29,8 +29,8 @@ namespace ImageGear.Formats.MetadataFilters
       public void  SetAccessor( ImageGear.Core.ImGearMetadataHead head, ImageGear.Formats.ImGearFormatMetadata  accessor ) 
       { 
          // A null accessor passes a null tree, which detaches the metadata from the head.
-         ImageGear.Core.ImGearMetadataTree tree = accessor != null ? accessor.c() : null;
-         global::a.__n4e07408562bedb8b60ce05c1.c( head, tree );
+         ImageGear.Core.ImGearMetadataTree tree = accessor != null ? accessor.MetadataTree : null;
+         App.Core.ExifMetadataHandler.SetExifTree( head, tree );
       }
       //
       // Returns the format value of this filter.  

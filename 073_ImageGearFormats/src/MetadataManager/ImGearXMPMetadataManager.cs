@@ -8,9 +8,9 @@ namespace ImageGear.Formats.MetadataManager
 	/// This class links XMP metadata to a metadata head. It finds the XMP tree and attaches one
 	/// ImGearXMPMetadataRoot to it.
 	/// </summary>
-	internal class ImGearXMPMetadataManager : IImGearMetadataFormatAccessor
+	internal class ImGearXMPMetadataManager : App.Metadata.IMetadataAccessor
 	{
-        #region Implementation of IImGearMetadataFormatAccessor
+        #region Implementation of IMetadataAccessor
 
         /// <summary>
         /// This method gets accessor for XMP metadata tree of metadata head.
@@ -24,20 +24,20 @@ namespace ImageGear.Formats.MetadataManager
 			// lookup.
 			if(head.Child == null) return null;
             // Retrieve XMP tree
-            ImGearMetadataTree tree = ImGearXMPTreeHelper.GetTree(head);
+            ImGearMetadataTree tree = App.Core.XmpCodec.FindXmpTree(head);
 
             if (tree != null)
             {
                 // An accessor of another type is replaced. Otherwise the existing one is reused,
                 // so repeated calls return the same object.
-                if (tree.Accessor == null || !(tree.Accessor is ImGearXMPMetadataRoot))
+                if (tree.ExtraData == null || !(tree.ExtraData is ImGearXMPMetadataRoot))
                 {
                     // The accessor wraps the tree directly rather than a copy, so changes made
                     // through it modify the head's tree.
-                    tree.Accessor = new ImGearXMPMetadataRoot(tree);
+                    tree.ExtraData = new ImGearXMPMetadataRoot(tree);
                 }
 
-                return tree.Accessor as ImGearXMPMetadataRoot;
+                return tree.ExtraData as ImGearXMPMetadataRoot;
             }
             else return null;
 
@@ -54,7 +54,7 @@ namespace ImageGear.Formats.MetadataManager
             // A null accessor passes a null tree to SetTree.
             ImGearMetadataTree tree = accessor != null ? accessor.MetadataTree : null;
 
-            ImGearXMPTreeHelper.SetTree(head, tree);
+            App.Core.XmpCodec.SetXmpTree(head, tree);
         }
 
 		/// <summary>

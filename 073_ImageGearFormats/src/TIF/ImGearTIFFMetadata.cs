@@ -197,7 +197,7 @@ namespace ImageGear.Formats.TIF
         /// Initializes a new instance of the ImGearTIFFMetadata class.
         /// </summary>
 		public ImGearTIFFMetadata()
-            : base(new ImGearMetadataTree(ImGearMetadataFormats.TIF, Convert.ToInt32(ImGearTIFTagIDs.IMAGEGEAR_VENDOR_EXTENSIONS)))
+            : base(new ImGearMetadataTree(ImGearMetadataFormats.TIF, Convert.ToInt32(ImGearTIFTagIDs.FORMAT)))
 		{
 		}
 		#endregion 
@@ -213,7 +213,7 @@ namespace ImageGear.Formats.TIF
             {
                 // A missing tag gives null rather than a default of 0, so callers can tell "not
                 // present" apart from a stored zero.
-                var val = base.RawData.FindValue<uint>(ImGearTIFTagIDs.NEW_SUB_FILE_TYPE);
+                var val = base.MetadataTree.GetUInt32(ImGearTIFTagIDs.NEW_SUBFILE_TYPE);
                 if ( val == null )
                 {
                     return null;
@@ -227,7 +227,7 @@ namespace ImageGear.Formats.TIF
 				// A null value is passed straight to SetValue, the same as for every other setter
 				// in this class, so clearing works the same way for enum fields and plain numeric
 				// fields.
-				this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.NEW_SUB_FILE_TYPE, value.HasValue ? (UInt32?)value.Value : null);
+				this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.NEW_SUBFILE_TYPE, value.HasValue ? (UInt32?)value.Value : null);
 			}
 		}
 
@@ -238,7 +238,7 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                var val = base.RawData.FindValue<UInt16>(ImGearTIFTagIDs.SUB_FILE_TYPE);
+                var val = base.MetadataTree.GetUInt16(ImGearTIFTagIDs.SUBFILE_TYPE);
                 if ( val == null )
                 {
                     return null;
@@ -249,7 +249,7 @@ namespace ImageGear.Formats.TIF
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SUB_FILE_TYPE, value.HasValue ? (UInt16?)value.Value : null);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SUBFILE_TYPE, value.HasValue ? (UInt16?)value.Value : null);
             }
         }
 
@@ -260,11 +260,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32>(ImGearTIFTagIDs.IMAGE_WIDTH);
+                return this.MetadataTree.GetUInt32(ImGearTIFTagIDs.IMAGE_WIDTH);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.IMAGE_WIDTH, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.IMAGE_WIDTH, value);
             }
         }
 
@@ -275,11 +275,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32>(ImGearTIFTagIDs.IMAGE_LENGTH);
+                return this.MetadataTree.GetUInt32(ImGearTIFTagIDs.IMAGE_HEIGHT);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.IMAGE_LENGTH, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.IMAGE_HEIGHT, value);
             }
         }
 
@@ -290,11 +290,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.BITS_PER_SAMPLE);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.BITS_PER_SAMPLE);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.BITS_PER_SAMPLE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.BITS_PER_SAMPLE, value);
             }
         }
 
@@ -305,7 +305,7 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                var val = base.RawData.FindValue<UInt16>(ImGearTIFTagIDs.COMPRESSION);
+                var val = base.MetadataTree.GetUInt16(ImGearTIFTagIDs.COMPRESSION);
                 if ( val == null )
                 {
                     return null;
@@ -314,7 +314,7 @@ namespace ImageGear.Formats.TIF
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.COMPRESSION, value.HasValue ? (UInt16?)value.Value : null);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.COMPRESSION, value.HasValue ? (UInt16?)value.Value : null);
             }
         }
 
@@ -325,7 +325,7 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                var val = base.RawData.FindValue<UInt16>(ImGearTIFTagIDs.PHOTOMETRIC_INTERPRETATION);
+                var val = base.MetadataTree.GetUInt16(ImGearTIFTagIDs.PHOTO_INTERP);
                 if ( val == null )
                 {
                     return null;
@@ -334,7 +334,7 @@ namespace ImageGear.Formats.TIF
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PHOTOMETRIC_INTERPRETATION, value.HasValue ? (UInt16?)value.Value : null);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PHOTO_INTERP, value.HasValue ? (UInt16?)value.Value : null);
             }
         }
 
@@ -345,11 +345,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.THRESHOLDING);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.THRESHOLDING);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.THRESHOLDING, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.THRESHOLDING, value);
             }
         }
 
@@ -360,11 +360,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.CELL_WIDTH);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.CELL_WIDTH);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.CELL_WIDTH, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.CELL_WIDTH, value);
             }
         }
 
@@ -375,11 +375,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.CELL_LENGTH);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.CELL_HEIGHT);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.CELL_LENGTH, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.CELL_HEIGHT, value);
             }
         }
 
@@ -390,7 +390,7 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                var val = base.RawData.FindValue<UInt16>(ImGearTIFTagIDs.FILL_ORDER);
+                var val = base.MetadataTree.GetUInt16(ImGearTIFTagIDs.FILL_ORDER);
                 if ( val == null )
                 {
                     return null;
@@ -399,7 +399,7 @@ namespace ImageGear.Formats.TIF
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.FILL_ORDER, value.HasValue ? (UInt16?)value.Value : null);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.FILL_ORDER, value.HasValue ? (UInt16?)value.Value : null);
             }
         }
 
@@ -410,11 +410,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.DOCUMENT_NAME);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.DOC_NAME);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.DOCUMENT_NAME, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.DOC_NAME, value);
             }
         }
 
@@ -425,11 +425,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.IMAGEDESCRIPTION);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.DESCRIPTION);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.IMAGEDESCRIPTION, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.DESCRIPTION, value);
             }
         }
 
@@ -440,11 +440,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.TIFF_MAKE);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.MAKE);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TIFF_MAKE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.MAKE, value);
             }
         }
 
@@ -455,11 +455,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.TIFF_MODEL);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.MODEL);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TIFF_MODEL, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.MODEL, value);
             }
         }
 		
@@ -470,11 +470,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.STRIP_OFFSETS);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.STRIP_OFFSETS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.STRIP_OFFSETS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.STRIP_OFFSETS, value);
             }
         }
 
@@ -485,7 +485,7 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                var val = base.RawData.FindValue<UInt16>(ImGearTIFTagIDs.ORIENTATION);
+                var val = base.MetadataTree.GetUInt16(ImGearTIFTagIDs.ORIENTATION);
                 if ( val == null )
                 {
                     return null;
@@ -494,7 +494,7 @@ namespace ImageGear.Formats.TIF
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.ORIENTATION, value.HasValue ? (UInt16?)value.Value : null);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.ORIENTATION, value.HasValue ? (UInt16?)value.Value : null);
             }
         }
 
@@ -505,11 +505,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.SAMPLESPERPIXEL);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.SAMPLES_PER_PIXEL);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SAMPLESPERPIXEL, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SAMPLES_PER_PIXEL, value);
             }
         }
 
@@ -520,11 +520,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32>(ImGearTIFTagIDs.ROWS_PER_STRIP);
+                return this.MetadataTree.GetUInt32(ImGearTIFTagIDs.ROWS_PER_STRIP);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.ROWS_PER_STRIP, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.ROWS_PER_STRIP, value);
             }
         }
 
@@ -535,11 +535,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.STRIP_BYTE_COUNTS);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.STRIP_BYTE_COUNT);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.STRIP_BYTE_COUNTS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.STRIP_BYTE_COUNT, value);
             }
         }
 
@@ -550,11 +550,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.MIN_SAMPLE_VALUE);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.MIN_SAMPLE_VAL);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.MIN_SAMPLE_VALUE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.MIN_SAMPLE_VAL, value);
             }
         }
 
@@ -565,11 +565,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.MAX_SAMPLE_VALUE);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.MAX_SAMPLE_VAL);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.MAX_SAMPLE_VALUE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.MAX_SAMPLE_VAL, value);
             }
         }
 
@@ -582,11 +582,11 @@ namespace ImageGear.Formats.TIF
             {
                 // The resolution is kept as a rational value (numerator and denominator), not as a
                 // floating-point number, so no precision is lost on a round trip.
-                return this.RawData.FindValue<ImGearRationalUInt>(ImGearTIFTagIDs.XRESOLUTION);
+                return this.MetadataTree.GetRationalUInt(ImGearTIFTagIDs.X_RES);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.XRESOLUTION, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.X_RES, value);
             }
         }
 
@@ -597,11 +597,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<ImGearRationalUInt>(ImGearTIFTagIDs.YRESOLUTION);
+                return this.MetadataTree.GetRationalUInt(ImGearTIFTagIDs.Y_RES);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.YRESOLUTION, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.Y_RES, value);
             }
         }
 
@@ -612,7 +612,7 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                var val = base.RawData.FindValue<UInt16>(ImGearTIFTagIDs.PLANAR_CONFIG);
+                var val = base.MetadataTree.GetUInt16(ImGearTIFTagIDs.PLANAR_CONFIG);
                 if ( val == null )
                 {
                     return null;
@@ -621,7 +621,7 @@ namespace ImageGear.Formats.TIF
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PLANAR_CONFIG, value.HasValue ? (UInt16?)value.Value : null);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PLANAR_CONFIG, value.HasValue ? (UInt16?)value.Value : null);
             }
         }
 
@@ -632,11 +632,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.PAGENAME);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.PAGE_NAME);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PAGENAME, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PAGE_NAME, value);
             }
         }
 
@@ -647,11 +647,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<ImGearRationalUInt>(ImGearTIFTagIDs.XPOSITION);
+                return this.MetadataTree.GetRationalUInt(ImGearTIFTagIDs.X_POS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.XPOSITION, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.X_POS, value);
             }
         }
 
@@ -662,11 +662,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<ImGearRationalUInt>(ImGearTIFTagIDs.YPOSITION);
+                return this.MetadataTree.GetRationalUInt(ImGearTIFTagIDs.Y_POS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.YPOSITION, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.Y_POS, value);
             }
         }
 
@@ -677,11 +677,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.FREE_OFFSETS);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.FREE_OFFSETS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.FREE_OFFSETS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.FREE_OFFSETS, value);
             }
         }
 
@@ -692,11 +692,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.FREE_BYTE_COUNTS);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.FREE_BYTE_COUNTS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.FREE_BYTE_COUNTS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.FREE_BYTE_COUNTS, value);
             }
         }
 
@@ -707,11 +707,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.GRAY_RESPONSE_UNIT);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.GRAY_RESPONSE_UNIT);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.GRAY_RESPONSE_UNIT, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.GRAY_RESPONSE_UNIT, value);
             }
         }
 
@@ -722,11 +722,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.GRAY_RESPONSE_CURVE);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.GRAY_RESPONSE_CURVE);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.GRAY_RESPONSE_CURVE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.GRAY_RESPONSE_CURVE, value);
             }
         }
 
@@ -737,11 +737,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32>(ImGearTIFTagIDs.T4OPTIONS);
+                return this.MetadataTree.GetUInt32(ImGearTIFTagIDs.T4_OPTIONS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.T4OPTIONS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.T4_OPTIONS, value);
             }
         }
 
@@ -752,11 +752,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32>(ImGearTIFTagIDs.T6OPTIONS);
+                return this.MetadataTree.GetUInt32(ImGearTIFTagIDs.T6_OPTIONS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.T6OPTIONS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.T6_OPTIONS, value);
             }
         }
 
@@ -767,7 +767,7 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                var val = base.RawData.FindValue<UInt16>(ImGearTIFTagIDs.RESOLUTIONUNIT);
+                var val = base.MetadataTree.GetUInt16(ImGearTIFTagIDs.RES_UNIT);
                 if ( val == null )
                 {
                     return null;
@@ -776,7 +776,7 @@ namespace ImageGear.Formats.TIF
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.RESOLUTIONUNIT, value.HasValue ? (UInt16?)value.Value : null);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.RES_UNIT, value.HasValue ? (UInt16?)value.Value : null);
             }
         }
 
@@ -787,11 +787,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.PAGENUMBER);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.PAGE_NUMBER);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PAGENUMBER, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PAGE_NUMBER, value);
             }
         }
 
@@ -802,11 +802,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.TRANSFER_FUNCTION);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.TRANSFER_FUNC);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TRANSFER_FUNCTION, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TRANSFER_FUNC, value);
             }
         }
 
@@ -817,11 +817,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.SOFTWARE);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.SOFTWARE);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SOFTWARE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SOFTWARE, value);
             }
         }
 
@@ -835,13 +835,13 @@ namespace ImageGear.Formats.TIF
             // follow "YYYY:MM:DD HH:MM:SS".
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.DATETIME);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.DATE_TIME);
             }
             set
             {
                 // Any string is stored unchanged; s_DateTimeToString produces the fixed layout
                 // that the parser accepts.
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.DATETIME, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.DATE_TIME, value);
             }
         }
 
@@ -852,11 +852,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.ARTIST);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.ARTIST);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.ARTIST, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.ARTIST, value);
             }
         }
 
@@ -867,11 +867,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.HOSTCOMPUTER);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.HOST_COMPUTER);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.HOSTCOMPUTER, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.HOST_COMPUTER, value);
             }
         }
 
@@ -882,7 +882,7 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                var val = base.RawData.FindValue<UInt16>(ImGearTIFTagIDs.PREDICTOR_TYPE);
+                var val = base.MetadataTree.GetUInt16(ImGearTIFTagIDs.PREDICTOR);
                 if ( val == null )
                 {
                     return null;
@@ -891,7 +891,7 @@ namespace ImageGear.Formats.TIF
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PREDICTOR_TYPE, value.HasValue ? (UInt16?)value.Value : null);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PREDICTOR, value.HasValue ? (UInt16?)value.Value : null);
             }
         }
 
@@ -902,11 +902,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<ImGearRationalUInt[]>(ImGearTIFTagIDs.WHITE_POINT);
+                return this.MetadataTree.GetRationalUIntArray(ImGearTIFTagIDs.WHITE_POINT);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.WHITE_POINT, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.WHITE_POINT, value);
             }
         }
 
@@ -917,11 +917,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<ImGearRationalUInt[]>(ImGearTIFTagIDs.PRIMARY_CHROMATICITIES);
+                return this.MetadataTree.GetRationalUIntArray(ImGearTIFTagIDs.PRIMARY_CHROMA);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PRIMARY_CHROMATICITIES, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.PRIMARY_CHROMA, value);
             }
         }
 
@@ -932,11 +932,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.COLOR_MAP);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.COLOR_MAP);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.COLOR_MAP, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.COLOR_MAP, value);
             }
         }
 
@@ -947,11 +947,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.HALFTONE_HINTS);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.HALFTONE_HINTS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.HALFTONE_HINTS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.HALFTONE_HINTS, value);
             }
         }
 
@@ -962,11 +962,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32>(ImGearTIFTagIDs.TILE_WIDTH);
+                return this.MetadataTree.GetUInt32(ImGearTIFTagIDs.TILE_WIDTH);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TILE_WIDTH, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TILE_WIDTH, value);
             }
         }
 
@@ -977,11 +977,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32>(ImGearTIFTagIDs.TILE_LENGTH);
+                return this.MetadataTree.GetUInt32(ImGearTIFTagIDs.TILE_HEIGHT);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TILE_LENGTH, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TILE_HEIGHT, value);
             }
         }
 
@@ -992,11 +992,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.TILE_OFFSETS);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.TILE_OFFSETS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TILE_OFFSETS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TILE_OFFSETS, value);
             }
         }
 
@@ -1007,11 +1007,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.TILE_BYTE_COUNTS);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.TILE_BYTE_COUNT);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TILE_BYTE_COUNTS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TILE_BYTE_COUNT, value);
             }
         }
 
@@ -1022,11 +1022,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.INK_SET);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.INK_SET);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.INK_SET, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.INK_SET, value);
             }
         }
 
@@ -1039,13 +1039,13 @@ namespace ImageGear.Formats.TIF
             {
                 // The tag is stored as one string with NUL separators, and this getter splits it
                 // into separate ink names.
-                return ImGearTIFFMetadata.s_SplitString(this.RawData.FindValue<string>(ImGearTIFTagIDs.INK_NAMES), '\0');
+                return ImGearFormatMetadata.SplitValues(this.MetadataTree.GetString(ImGearTIFTagIDs.INK_NAMES), '\0');
             }
             set
             {
                 // The names are joined with NUL separators before storing, which mirrors the split
                 // done in the getter.
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.INK_NAMES, ImGearTIFFMetadata.s_CombineString(value, '\0'));
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.INK_NAMES, ImGearFormatMetadata.JoinValues(value, '\0'));
             }
         }
 
@@ -1056,11 +1056,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.NUMBEROFINKS);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.NUMBER_OF_INKS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.NUMBEROFINKS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.NUMBER_OF_INKS, value);
             }
         }
 
@@ -1071,11 +1071,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.DOT_RANGE);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.DOT_RANGE);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.DOT_RANGE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.DOT_RANGE, value);
             }
         }
 
@@ -1086,11 +1086,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.TARGET_PRINTER);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.TARGET_PRINTER);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TARGET_PRINTER, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TARGET_PRINTER, value);
             }
         }
 
@@ -1103,11 +1103,11 @@ namespace ImageGear.Formats.TIF
             {
                 // The samples are read as raw bytes, so no per-sample type conversion is done
                 // here.
-                return this.RawData.FindValue<byte[]>(ImGearTIFTagIDs.EXTRA_SAMPLES);
+                return this.MetadataTree.GetUInt8Array(ImGearTIFTagIDs.EXTRA_SAMPLES);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.EXTRA_SAMPLES, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.EXTRA_SAMPLES, value);
             }
         }
 
@@ -1118,11 +1118,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.SAMPLEFORMAT);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.SAMPLE_FORMAT);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SAMPLEFORMAT, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SAMPLE_FORMAT, value);
             }
         }
 
@@ -1133,11 +1133,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.S_MIN_SAMPLE_VALUE);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.SMIN_SAMPLE_VAL);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.S_MIN_SAMPLE_VALUE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SMIN_SAMPLE_VAL, value);
             }
         }
 
@@ -1148,11 +1148,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.S_MAX_SAMPLE_VALUE);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.SMAX_SAMPLE_VAL);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.S_MAX_SAMPLE_VALUE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.SMAX_SAMPLE_VAL, value);
             }
         }
 
@@ -1163,11 +1163,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.TRANSFER_RANGE);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.TRANSFER_RANGE);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TRANSFER_RANGE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.TRANSFER_RANGE, value);
             }
         }
 
@@ -1178,11 +1178,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.JPEG_PROC);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.JPEG_PROC);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_PROC, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_PROC, value);
             }
         }
 
@@ -1193,11 +1193,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32>(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT);
+                return this.MetadataTree.GetUInt32(ImGearTIFTagIDs.JPEG_INTERCHANGE);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_INTERCHANGE, value);
             }
         }
 
@@ -1208,11 +1208,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32>(ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT_LENGTH);
+                return this.MetadataTree.GetUInt32(ImGearTIFTagIDs.JPEG_INTERCHANGE_LEN);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_INTERCHANGE_FORMAT_LENGTH, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_INTERCHANGE_LEN, value);
             }
         }
 
@@ -1223,11 +1223,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.JPEG_RESTART_INTERVAL);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.JPEG_RESTART_INTERVAL);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_RESTART_INTERVAL, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_RESTART_INTERVAL, value);
             }
         }
 
@@ -1238,11 +1238,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.JPEG_LOSSLESS_PREDICTORS);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.JPEG_LOSSLESS_PREDICTOR);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_LOSSLESS_PREDICTORS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_LOSSLESS_PREDICTOR, value);
             }
         }
 
@@ -1253,11 +1253,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.JPEG_POINT_TRANSFORMS);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.JPEG_POINT_TRANSFORMS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_POINT_TRANSFORMS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_POINT_TRANSFORMS, value);
             }
         }
 
@@ -1268,11 +1268,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.JPEG_QTABLES);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.JPEG_Q_TABLES);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_QTABLES, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_Q_TABLES, value);
             }
         }
 
@@ -1283,11 +1283,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.JPEG_DC_TABLES);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.JPEG_DC_TABLES);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_DC_TABLES, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_DC_TABLES, value);
             }
         }
 
@@ -1298,11 +1298,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.JPEG_AC_TABLES);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.JPEG_AC_TABLES);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_AC_TABLES, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.JPEG_AC_TABLES, value);
             }
         }
 
@@ -1313,11 +1313,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<ImGearRationalUInt[]>(ImGearTIFTagIDs.YCbCr_COEFFICIENTS);
+                return this.MetadataTree.GetRationalUIntArray(ImGearTIFTagIDs.YCBCR_COEFFICIENTS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.YCbCr_COEFFICIENTS, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.YCBCR_COEFFICIENTS, value);
             }
         }
 
@@ -1328,11 +1328,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16[]>(ImGearTIFTagIDs.YCbCr_SUB_SAMPLING);
+                return this.MetadataTree.GetUInt16Array(ImGearTIFTagIDs.YCBCR_SUBSAMPLING);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.YCbCr_SUB_SAMPLING, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.YCBCR_SUBSAMPLING, value);
             }
         }
 
@@ -1343,11 +1343,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt16>(ImGearTIFTagIDs.YCbCr_POSITIONING);
+                return this.MetadataTree.GetUInt16(ImGearTIFTagIDs.YCBCR_POS);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.YCbCr_POSITIONING, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.YCBCR_POS, value);
             }
         }
 
@@ -1358,11 +1358,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<UInt32[]>(ImGearTIFTagIDs.REFERENCE_BLACK_WHITE);
+                return this.MetadataTree.GetUInt32Array(ImGearTIFTagIDs.REFERENCE_BLACK_WHITE);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.REFERENCE_BLACK_WHITE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.REFERENCE_BLACK_WHITE, value);
             }
         }
 
@@ -1373,11 +1373,11 @@ namespace ImageGear.Formats.TIF
         {
             get
             {
-                return this.RawData.FindValue<string>(ImGearTIFTagIDs.COPYRIGHT);
+                return this.MetadataTree.GetString(ImGearTIFTagIDs.COPYRIGHT);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.COPYRIGHT, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.COPYRIGHT, value);
             }
         }
 
@@ -1390,11 +1390,11 @@ namespace ImageGear.Formats.TIF
             {
                 // The profile is returned as an opaque byte block; nothing in this class reads its
                 // contents.
-                return this.RawData.FindValue<byte[]>(ImGearTIFTagIDs.INTERCOLORPROFILE);
+                return this.MetadataTree.GetUInt8Array(ImGearTIFTagIDs.ICC_PROFILE);
             }
             set
             {
-                this.RawData.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.INTERCOLORPROFILE, value);
+                this.MetadataTree.SetValue(ImGearMetadataFormats.TIF, ImGearTIFTagIDs.ICC_PROFILE, value);
             }
         }
         #endregion

@@ -53,7 +53,7 @@ namespace ImageGear.Formats.XMP
             {
                 // A null input is reported through ImGearException with GENERAL_IMPROPER_VALUE
                 // instead of being treated as empty.
-                ImGearException.ThrowError(ImGearErrorCodes.GENERAL_IMPROPER_VALUE);
+                ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
             }
 
             this.mValues = new List<T>();

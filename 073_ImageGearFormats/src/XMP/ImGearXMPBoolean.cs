@@ -30,7 +30,7 @@ namespace ImageGear.Formats.XMP
       public bool Value
       { get { return boolValue; } }
 
-      internal override void      a( string s)
+      internal override void      SetValueFromString(string s)
       {
           bool parsed;
           // Text that is not a valid boolean leaves the current value unchanged rather than

@@ -198,7 +198,7 @@ namespace ImageGear.Formats.XMP
             }
         }
 
-        internal override void ParseValue(string value)
+        internal override void SetValueFromString(string value)
         {
 
         }
@@ -218,7 +218,7 @@ namespace ImageGear.Formats.XMP
         /// case. Unrecognised names are ignored. If a name appears twice, the later value wins. A
         /// real value that fails to parse is stored as null, so that channel simply becomes absent.
         /// </summary>
-        internal override void ReadQualifiers(NameAndValue[] qualifiers)
+        internal override void SetValues(NameAndValue[] qualifiers)
         {
             for (int i = 0; i < qualifiers.Length; ++i)
             {
@@ -226,17 +226,17 @@ namespace ImageGear.Formats.XMP
                 {
                     case "swatchName":
                         {
-                            swatchName = ImGearXMPString.Parse(qualifiers[i].Value);
+                            swatchName = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                     case "mode":
                         {
-                            mode = ImGearXMPString.Parse(qualifiers[i].Value);
+                            mode = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                     case "type":
                         {
-                            type = ImGearXMPString.Parse(qualifiers[i].Value);
+                            type = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                     // The CMYK channels and L are parsed as reals. Red, green, blue, A and B are
@@ -263,17 +263,17 @@ namespace ImageGear.Formats.XMP
                         }
                     case "red":
                         {
-                            red = ImGearXMPInteger.Parse(qualifiers[i].Value);
+                            red = ImGearXMPInteger.FromString(qualifiers[i].Value);
                             break;
                         }
                     case "green":
                         {
-                            green = ImGearXMPInteger.Parse(qualifiers[i].Value);
+                            green = ImGearXMPInteger.FromString(qualifiers[i].Value);
                             break;
                         }
                     case "blue":
                         {
-                            blue = ImGearXMPInteger.Parse(qualifiers[i].Value);
+                            blue = ImGearXMPInteger.FromString(qualifiers[i].Value);
                             break;
                         }
                     case "L":
@@ -283,12 +283,12 @@ namespace ImageGear.Formats.XMP
                         }
                     case "A":
                         {
-                            a = ImGearXMPInteger.Parse(qualifiers[i].Value);
+                            a = ImGearXMPInteger.FromString(qualifiers[i].Value);
                             break;
                         }
                     case "B":
                         {
-                            b = ImGearXMPInteger.Parse(qualifiers[i].Value);
+                            b = ImGearXMPInteger.FromString(qualifiers[i].Value);
                             break;
                         }
                 }
@@ -301,7 +301,7 @@ namespace ImageGear.Formats.XMP
         /// uses a decimal comma. That keeps the output readable by Parse, which also uses the
         /// invariant culture.
         /// </summary>
-        internal override NameAndValue[] SerializeQualifiers()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> qualifiers = new List<NameAndValue>();
             if (swatchName != null)

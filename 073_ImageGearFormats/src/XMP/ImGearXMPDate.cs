@@ -43,7 +43,7 @@ namespace ImageGear.Formats.XMP
         /// The range checks therefore run again, and the current fields are all replaced, including
         /// with nulls.
         /// </summary>
-        internal override void ParseValue(string value)
+        internal override void SetValueFromString(string value)
         {
             ImGearXMPDate parsedValue = Parse(value);
             Year = parsedValue.Year;
@@ -161,32 +161,32 @@ namespace ImageGear.Formats.XMP
 
             if (rest.Length > 0)
             {
-                date.Year = ImGearXMPInteger.Parse(rest.Substring(0, 4));
+                date.Year = ImGearXMPInteger.FromString(rest.Substring(0, 4));
                 rest = rest.Substring(Math.Min(5, rest.Length));
             }
             if (rest.Length > 0)
             {
-                date.Month = ImGearXMPInteger.Parse(rest.Substring(0, 2));
+                date.Month = ImGearXMPInteger.FromString(rest.Substring(0, 2));
                 rest = rest.Substring(Math.Min(3, rest.Length));
             }
             if (rest.Length > 0)
             {
-                date.Day = ImGearXMPInteger.Parse(rest.Substring(0, 2));
+                date.Day = ImGearXMPInteger.FromString(rest.Substring(0, 2));
                 rest = rest.Substring(Math.Min(3, rest.Length));
             }
             if (rest.Length > 0)
             {
-                date.Hour = ImGearXMPInteger.Parse(rest.Substring(0, 2));
+                date.Hour = ImGearXMPInteger.FromString(rest.Substring(0, 2));
                 rest = rest.Substring(Math.Min(3, rest.Length));
             }
             if (rest.Length > 0)
             {
-                date.Minute = ImGearXMPInteger.Parse(rest.Substring(0, 2));
+                date.Minute = ImGearXMPInteger.FromString(rest.Substring(0, 2));
                 rest = rest.Substring(Math.Min(3, rest.Length));
             }
             if (rest.Length > 0)
             {
-                date.Second = ImGearXMPInteger.Parse(rest.Substring(0, 2));
+                date.Second = ImGearXMPInteger.FromString(rest.Substring(0, 2));
                 // Only the two seconds digits are consumed here, so a following '.' or zone sign
                 // stays at the front of the remainder.
                 rest = rest.Substring(Math.Min(2, rest.Length));
@@ -198,7 +198,7 @@ namespace ImageGear.Formats.XMP
                 int i = 1;
                 while ((i < rest.Length) && (Char.IsDigit(rest[i])))
                     ++i;
-                date.Fraction = ImGearXMPInteger.Parse(rest.Substring(1, i - 1));
+                date.Fraction = ImGearXMPInteger.FromString(rest.Substring(1, i - 1));
                 rest = rest.Substring(i);
             }
             string zoneSign = null;
@@ -223,12 +223,12 @@ namespace ImageGear.Formats.XMP
                 {
                     // The sign is put in front of the digits so the hour offset carries it. For
                     // example, "-05:00" gives ZoneOffsetHour -5.
-                    date.ZoneOffsetHour = ImGearXMPInteger.Parse(zoneSign + rest.Substring(0, 2));
+                    date.ZoneOffsetHour = ImGearXMPInteger.FromString(zoneSign + rest.Substring(0, 2));
                     rest = rest.Substring(Math.Min(3, rest.Length));
                 }
                 if (rest.Length > 0)
                 {
-                    date.ZoneOffsetMinute = ImGearXMPInteger.Parse(zoneSign + rest.Substring(0, 2));
+                    date.ZoneOffsetMinute = ImGearXMPInteger.FromString(zoneSign + rest.Substring(0, 2));
                     rest = rest.Substring(Math.Min(2, rest.Length));
                 }
             }
@@ -248,7 +248,7 @@ namespace ImageGear.Formats.XMP
                 {
                     if ((value.Value < 0) || (value.Value > 9999))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorINVALID_PARAMS);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                     }
                 }
                 year = value;
@@ -266,7 +266,7 @@ namespace ImageGear.Formats.XMP
                 {
                     if ((value.Value < 1) || (value.Value > 12))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorINVALID_PARAMS);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                     }
                 }
                 month = value;
@@ -284,7 +284,7 @@ namespace ImageGear.Formats.XMP
                 {
                     if ((value.Value < 0) || (value.Value > 31))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorINVALID_PARAMS);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                     }
                 }
                 day = value;
@@ -302,7 +302,7 @@ namespace ImageGear.Formats.XMP
                 {
                     if ((value.Value < 0) || (value.Value > 23))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorINVALID_PARAMS);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                     }
                 }
                 hour = value;
@@ -320,7 +320,7 @@ namespace ImageGear.Formats.XMP
                 {
                     if ((value.Value < 0) || (value.Value > 59))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorINVALID_PARAMS);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                     }
                 }
                 minute = value;
@@ -338,7 +338,7 @@ namespace ImageGear.Formats.XMP
                 {
                     if ((value.Value < 0) || (value.Value > 59))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorINVALID_PARAMS);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                     }
                 }
                 second = value;
@@ -356,7 +356,7 @@ namespace ImageGear.Formats.XMP
                 {
                     if (value.Value < 0)
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorINVALID_PARAMS);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                     }
                 }
                 fraction = value;
@@ -377,7 +377,7 @@ namespace ImageGear.Formats.XMP
                 {
                     if ((value.Value < -23) || (value.Value > 23))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorINVALID_PARAMS);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                     }
                 }
                 zoneOffsetHour = value;
@@ -395,7 +395,7 @@ namespace ImageGear.Formats.XMP
                 {
                     if ((value.Value < 0) || (value.Value > 59))
                     {
-                        ImGearException.ThrowError(ImGearErrorCodes.ImGearErrorINVALID_PARAMS);
+                        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
                     }
                 }
                 zoneOffsetMinute = value;

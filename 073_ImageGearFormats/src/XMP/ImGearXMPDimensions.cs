@@ -57,7 +57,7 @@ namespace ImageGear.Formats.XMP
                 return unit;
             }
         }
-        internal override void ParseValue(string value)
+        internal override void SetValueFromString(string value)
         {
         }
 
@@ -70,7 +70,7 @@ namespace ImageGear.Formats.XMP
         /// Width and height arrive under the short names "w" and "h". Unknown names are ignored. A
         /// value that fails to parse leaves that field null.
         /// </summary>
-        internal override void ReadQualifiers(NameAndValue[] qualifiers)
+        internal override void SetValues(NameAndValue[] qualifiers)
         {
             for (int i = 0; i < qualifiers.Length; ++i)
             {
@@ -88,7 +88,7 @@ namespace ImageGear.Formats.XMP
                         }
                     case "unit":
                         {
-                            unit = ImGearXMPString.Parse(qualifiers[i].Value);
+                            unit = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                 }
@@ -99,7 +99,7 @@ namespace ImageGear.Formats.XMP
         /// Width and height use the invariant culture so that they round-trip through
         /// ImGearXMPReal.Parse. With no fields set, this returns null instead of an empty array.
         /// </summary>
-        internal override NameAndValue[] SerializeQualifiers()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> qualifiers = new List<NameAndValue>();
             if (width != null)

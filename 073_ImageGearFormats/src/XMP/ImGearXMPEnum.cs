@@ -27,7 +27,7 @@ namespace ImageGear.Formats.XMP
          enumValue = value;
       }
 
-      internal override void   a( string s)
+      internal override void   SetValueFromString(string s)
       {
           
          // The parse is case-sensitive and throws on an unknown name. Because FromString has no
@@ -58,7 +58,7 @@ namespace ImageGear.Formats.XMP
                 return null;
 
             ImGearXMPEnum<T> result = new ImGearXMPEnum<T>();
-            result.a( text );
+            result.SetValueFromString( text );
             return result;
         }
    }

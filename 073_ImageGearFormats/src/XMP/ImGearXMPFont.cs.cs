@@ -132,7 +132,7 @@ namespace ImageGear.Formats.XMP
             }
         }
 
-        internal override void ParseValue(string value)
+        internal override void SetValueFromString(string value)
         {
 
         }
@@ -146,7 +146,7 @@ namespace ImageGear.Formats.XMP
         /// Copies recognised field names into the matching typed fields. Names are case-sensitive,
         /// unknown names are ignored, and if a name repeats, the later value wins.
         /// </summary>
-        internal override void ReadQualifiers(NameAndValue[] qualifiers)
+        internal override void SetValues(NameAndValue[] qualifiers)
         {
             for (int i = 0; i < qualifiers.Length; ++i)
             {
@@ -154,37 +154,37 @@ namespace ImageGear.Formats.XMP
                 {
                     case "fontName":
                         {
-                            fontName = ImGearXMPString.Parse(qualifiers[i].Value);
+                            fontName = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                     case "fontFamily":
                         {
-                            fontFamily = ImGearXMPString.Parse(qualifiers[i].Value);
+                            fontFamily = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                     case "fontFace":
                         {
-                            fontFace = ImGearXMPString.Parse(qualifiers[i].Value);
+                            fontFace = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                     case "fontType":
                         {
-                            fontType = ImGearXMPString.Parse(qualifiers[i].Value);
+                            fontType = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                     case "versionString":
                         {
-                            versionString = ImGearXMPString.Parse(qualifiers[i].Value);
+                            versionString = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                     case "composite":
                         {
-                            composite = ImGearXMPBoolean.Parse(qualifiers[i].Value);
+                            composite = ImGearXMPBoolean.FromString(qualifiers[i].Value);
                             break;
                         }
                     case "fontFileName":
                         {
-                            fontFileName = ImGearXMPString.Parse(qualifiers[i].Value);
+                            fontFileName = ImGearXMPString.GetXMPString(qualifiers[i].Value);
                             break;
                         }
                     case "childFontFiles":
@@ -202,7 +202,7 @@ namespace ImageGear.Formats.XMP
         /// Writes the non-null fields in a fixed order. With no fields set, this returns null
         /// instead of an empty array.
         /// </summary>
-        internal override NameAndValue[] SerializeQualifiers()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> qualifiers = new List<NameAndValue>();
             if (fontName != null)

@@ -30,7 +30,7 @@ namespace ImageGear.Formats.XMP
         /// </summary>
         internal string GetNamespacePrefix(string strNamespaceURI)
         {
-            string strRes = Core.ImGearMetadataUtils.getNameSpacePrefix(Metadata, strNamespaceURI);
+            string strRes = Core.ImGearMetadataUtils.getNameSpacePrefix(MetadataTree, strNamespaceURI);
             if (strRes == null && strNamespaceURI == NamespaceURI)
                 strRes = DefaultNamespacePrefix;
 
@@ -49,8 +49,8 @@ namespace ImageGear.Formats.XMP
             if (tagT == null)
                 return null;
 
-            Core.ImGearMetadataLeaf valL = tagT.Children.GetLeaf
-                (ImGearXMPTagIDs.structFieldValue);
+            Core.ImGearMetadataLeaf valL = tagT.Children.LookUpLeaf3
+                (ImGearXMPTagIDs.Value);
 
             if (valL == null)
                 return null;
@@ -71,8 +71,8 @@ namespace ImageGear.Formats.XMP
 
             // GetTreeIfExist is relied on to return a usable Description node here, since the
             // result is used without a null check.
-            Core.ImGearMetadataTree rdf_Description = Metadata
-                .GetTreeIfExist(new Core.IGMetadataTreeDesc[] {
+            Core.ImGearMetadataTree rdf_Description = MetadataTree
+                .EnsurePath(new Core.IGMetadataTreeDesc[] {
                     new Core.IGMetadataTreeDesc(ImGearMetadataFormats.XMP,
                         ImGearXMPTagIDs.Description) });
 
@@ -82,22 +82,22 @@ namespace ImageGear.Formats.XMP
             }
             else
             {
-                Core.ImGearMetadataTree valT = rdf_Description.GetTreeIfExist
+                Core.ImGearMetadataTree valT = rdf_Description.EnsurePath
                     (new Core.IGMetadataTreeDesc[] {
                         new Core.IGMetadataTreeDesc(ImGearMetadataFormats.XMP,
                             ImGearXMPTagIDs.Property, strTag) });
 
-                Core.ImGearMetadataLeaf valL = valT.Children.GetLeaf(
-                    ImGearXMPTagIDs.structFieldValue);
+                Core.ImGearMetadataLeaf valL = valT.Children.LookUpLeaf3(
+                    ImGearXMPTagIDs.Value);
                 // Reuses an existing leaf so the tag keeps its position; a new leaf is added in
                 // order only the first time.
                 if (valL == null)
                 {
                     valL = new Core.ImGearMetadataLeaf
                         (ImGearMetadataFormats.XMP,
-                        (int)ImGearXMPTagIDs.structFieldValue,
+                        (int)ImGearXMPTagIDs.Value,
                         System.String.Copy(strValue),
-                        ImGearNativeDataTypes.CSTRING, false);
+                        ImGearNativeDataTypes.STRING, false);
 
                     valT.Children.AddOrdered(valL);
                 }
@@ -132,8 +132,8 @@ namespace ImageGear.Formats.XMP
                 // cause a null dereference on the next line.
                 Core.ImGearMetadataTree liT =
                     LabelT.Children[i] as Core.ImGearMetadataTree;
-                Core.ImGearMetadataLeaf valL = liT.Children.GetLeaf
-                    (ImGearXMPTagIDs.structFieldValue);
+                Core.ImGearMetadataLeaf valL = liT.Children.LookUpLeaf3
+                    (ImGearXMPTagIDs.Value);
                 if (valL != null)
                     strRes[i] = System.String.Copy(valL.Data as string);
             }
@@ -150,8 +150,8 @@ namespace ImageGear.Formats.XMP
         {
             string strTag = string.Format("{0}:{1}", strSchemaNamespacePrefix, strTagName);
 
-            Core.ImGearMetadataTree rdf_Description = Metadata
-                .GetTreeIfExist(new Core.IGMetadataTreeDesc[] {
+            Core.ImGearMetadataTree rdf_Description = MetadataTree
+                .EnsurePath(new Core.IGMetadataTreeDesc[] {
                     new Core.IGMetadataTreeDesc(ImGearMetadataFormats.XMP,
                         ImGearXMPTagIDs.Description) });
 
@@ -161,7 +161,7 @@ namespace ImageGear.Formats.XMP
             }
             else
             {
-                Core.ImGearMetadataTree oldLabelT = rdf_Description.GetTreeIfExist
+                Core.ImGearMetadataTree oldLabelT = rdf_Description.EnsurePath
                     (new Core.IGMetadataTreeDesc[] {
                         new Core.IGMetadataTreeDesc(ImGearMetadataFormats.XMP,
                             ImGearXMPTagIDs.Property, strTag) });
@@ -176,15 +176,15 @@ namespace ImageGear.Formats.XMP
                 for (int i = 0; i < strValues.Length; ++i)
                 {
                     Core.ImGearMetadataTree liT = new Core.ImGearMetadataTree
-                        (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.li);
+                        (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.Item);
                     LabelT.Children.Add(liT);
 
                     Core.ImGearMetadataLeaf valL =
                         new Core.ImGearMetadataLeaf
                         (ImGearMetadataFormats.XMP,
-                        (int)ImGearXMPTagIDs.structFieldValue,
+                        (int)ImGearXMPTagIDs.Value,
                         System.String.Copy(strValues[i]),
-                        ImGearNativeDataTypes.CSTRING, false);
+                        ImGearNativeDataTypes.STRING, false);
 
                     liT.Children.Add(valL);
                 }
@@ -213,11 +213,11 @@ namespace ImageGear.Formats.XMP
             {
                 Core.ImGearMetadataTree liT =
                     LabelT.Children[i] as Core.ImGearMetadataTree;
-                Core.ImGearMetadataLeaf valL = liT.Children.GetLeaf
-                    (ImGearXMPTagIDs.structFieldValue);
+                Core.ImGearMetadataLeaf valL = liT.Children.LookUpLeaf3
+                    (ImGearXMPTagIDs.Value);
                 if (valL != null)
                     strRes[i].Value = System.String.Copy(valL.Data as string);
-                Core.ImGearMetadataLeaf qualL = liT.Children.GetLeaf
+                Core.ImGearMetadataLeaf qualL = liT.Children.LookUpLeaf3
                     (ImGearXMPTagIDs.Qualifier);
 
                 if (qualL != null)
@@ -235,8 +235,8 @@ namespace ImageGear.Formats.XMP
         {
             string strTag = string.Format("{0}:{1}", strSchemaNamespacePrefix, strName);
 
-            Core.ImGearMetadataTree rdf_Description = Metadata
-                .GetTreeIfExist(new Core.IGMetadataTreeDesc[] {
+            Core.ImGearMetadataTree rdf_Description = MetadataTree
+                .EnsurePath(new Core.IGMetadataTreeDesc[] {
                     new Core.IGMetadataTreeDesc(ImGearMetadataFormats.XMP,
                         ImGearXMPTagIDs.Description) });
 
@@ -246,7 +246,7 @@ namespace ImageGear.Formats.XMP
             }
             else
             {
-                Core.ImGearMetadataTree tagT = rdf_Description.GetTreeIfExist
+                Core.ImGearMetadataTree tagT = rdf_Description.EnsurePath
                     (new Core.IGMetadataTreeDesc[] {
                         new Core.IGMetadataTreeDesc(ImGearMetadataFormats.XMP,
                             ImGearXMPTagIDs.Property, strTag) });
@@ -259,7 +259,7 @@ namespace ImageGear.Formats.XMP
                 for (int i = 0; i < valueL.Length; ++i)
                 {
                     Core.ImGearMetadataTree liT = new Core.ImGearMetadataTree
-                        (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.li);
+                        (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.Item);
                     LabelT.Children.Add(liT);
 
                     // The qualifier is written before the value; both must be non-null because
@@ -267,15 +267,15 @@ namespace ImageGear.Formats.XMP
                     Core.ImGearMetadataLeaf labelL = new Core.ImGearMetadataLeaf
                         (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.Qualifier,
                         System.String.Copy(valueL[i].Qualifier),
-                        ImGearNativeDataTypes.CSTRING, false);
+                        ImGearNativeDataTypes.STRING, false);
 
                     liT.Children.Add(labelL);
 
                     Core.ImGearMetadataLeaf valL = new Core.ImGearMetadataLeaf
                         (ImGearMetadataFormats.XMP,
-                        (int)ImGearXMPTagIDs.structFieldValue,
+                        (int)ImGearXMPTagIDs.Value,
                         System.String.Copy(valueL[i].Value),
-                        ImGearNativeDataTypes.CSTRING, false);
+                        ImGearNativeDataTypes.STRING, false);
 
                     liT.Children.Add(valL);
                 }
@@ -352,7 +352,7 @@ namespace ImageGear.Formats.XMP
         internal ImGearXMPInteger GetInteger(string strTagName)
         {
             string stValue = StructFieldValueBy(NamespaceURI, strTagName);
-            return ImGearXMPInteger.gs(stValue);
+            return ImGearXMPInteger.FromString(stValue);
         }
 
         /// <summary>
@@ -369,7 +369,7 @@ namespace ImageGear.Formats.XMP
             System.IConvertible
         {
             string stValue = StructFieldValueBy(NamespaceURI, strTagName);
-            return ImGearXMPEnum<T>.gr(stValue);
+            return ImGearXMPEnum<T>.FromString(stValue);
         }
 
         internal void SetValue<T>(string strTagName, ImGearXMPEnum<T> v)
@@ -385,7 +385,7 @@ namespace ImageGear.Formats.XMP
         internal ImGearXMPBoolean GetBoolean(string strTagName)
         {
             string stValue = StructFieldValueBy(NamespaceURI, strTagName);
-            return ImGearXMPBoolean.gt(stValue);
+            return ImGearXMPBoolean.FromString(stValue);
         }
 
         internal void SetValue(string strTagName, ImGearXMPBoolean v)
@@ -398,7 +398,7 @@ namespace ImageGear.Formats.XMP
         {
             string stValue = StructFieldValueBy
                (NamespaceURI, strTagName);
-            return ImGearXMPReal.a(stValue);
+            return ImGearXMPReal.Parse(stValue);
         }
 
         internal void SetValue(string strTagName, ImGearXMPReal v)
@@ -410,7 +410,7 @@ namespace ImageGear.Formats.XMP
         internal ImGearXMPDate GetDate(string strTagName)
         {
             string stValue = StructFieldValueBy(NamespaceURI, strTagName);
-            return ImGearXMPDate.gu(stValue);
+            return ImGearXMPDate.Parse(stValue);
         }
 
         internal void SetValue(string strTagName, ImGearXMPDate v)
@@ -424,7 +424,7 @@ namespace ImageGear.Formats.XMP
         internal ImGearXMPRational GetRational(string strTagName)
         {
             string strVal = StructFieldValueBy(NamespaceURI, strTagName);
-            return ImGearXMPRational.gv(strVal);
+            return ImGearXMPRational.Parse(strVal);
         }
 
         internal void SetValue(string strTagName, ImGearXMPRational v)
@@ -436,7 +436,7 @@ namespace ImageGear.Formats.XMP
         internal ImGearXMPString GetString(string strTagName)
         {
             string stValue = StructFieldValueBy(NamespaceURI, strTagName);
-            return ImGearXMPString.gd(stValue);
+            return ImGearXMPString.GetXMPString(stValue);
         }
 
         internal void SetValue(string strTagName, ImGearXMPString v)
@@ -465,7 +465,7 @@ namespace ImageGear.Formats.XMP
 
         internal void SetValue(string strTagName, ImGearXMPDimensions v)
         {
-            NameAndValue[] nv = v == null ? null : v.a();
+            NameAndValue[] nv = v == null ? null : v.GetValues();
             string NamespacePrefix = GetNamespacePrefix(NamespaceURI);
             string SchemaURI = "http://ns.adobe.com/xap/1.0/sType/Dimensions#";
             string strPref = GetNamespacePrefix(SchemaURI);
@@ -485,7 +485,7 @@ namespace ImageGear.Formats.XMP
 
         internal void SetValue(string strTagName, ImGearXMPBag<ImGearXMPString> value)
         {
-            string[] strValueL = value == null ? null : value.a();
+            string[] strValueL = value == null ? null : value.Serialize();
             this.TagValuesBy(NamespaceURI, strTagName, ImGearXMPTagIDs.Bag, strValueL);
         }
 
@@ -499,7 +499,7 @@ namespace ImageGear.Formats.XMP
 
         internal void SetValue(string strTagName, ImGearXMPSeq<ImGearXMPString> value)
         {
-            string[] strValueL = value == null ? null : value.a();
+            string[] strValueL = value == null ? null : value.Serialize();
             this.TagValuesBy(NamespaceURI, strTagName, ImGearXMPTagIDs.Seq, strValueL);
         }
 
@@ -514,7 +514,7 @@ namespace ImageGear.Formats.XMP
 
         internal void SetValue(string strTagName, ImGearXMPSeq<ImGearXMPInteger> value)
         {
-            string[] strValueL = value == null ? null : value.a();
+            string[] strValueL = value == null ? null : value.Serialize();
             this.TagValuesBy
                 (NamespaceURI, strTagName, ImGearXMPTagIDs.Seq, strValueL);
         }
@@ -529,7 +529,7 @@ namespace ImageGear.Formats.XMP
 
         internal void SetValue(string strTagName, ImGearXMPSeq<ImGearXMPRational> value)
         {
-            string[] strValueL = value == null ? null : value.a();
+            string[] strValueL = value == null ? null : value.Serialize();
             this.TagValuesBy(NamespaceURI, strTagName, ImGearXMPTagIDs.Seq, strValueL);
         }
 
@@ -544,7 +544,7 @@ namespace ImageGear.Formats.XMP
 
         internal void SetValue(string strTagName, ImGearXMPAlt<ImGearXMPString> value)
         {
-            string[] strValueL = value == null ? null : value.a();
+            string[] strValueL = value == null ? null : value.Serialize();
             this.TagValuesBy
                 (NamespaceURI, strTagName, ImGearXMPTagIDs.Alt, strValueL);
         }
@@ -559,7 +559,7 @@ namespace ImageGear.Formats.XMP
 
         internal void SetValue(string strTagName, ImGearXMPLangAlt value)
         {
-            QualifiedString[] strValueL = value == null ? null : value.a();
+            QualifiedString[] strValueL = value == null ? null : value.Serialize();
             this.SaveQualifiedStringsBy(NamespaceURI, strTagName, strValueL);
         }
 
@@ -607,7 +607,7 @@ namespace ImageGear.Formats.XMP
             for (int i = 0; i < list_T.Children.Count; ++i)
             {
                 if (list_T.Children[i].Tag ==
-                    (int)ImGearXMPTagIDs.li &&
+                    (int)ImGearXMPTagIDs.Item &&
                     list_T.Children[i] is Core.ImGearMetadataTree)
                 {
                     Core.ImGearMetadataTree item_T =
@@ -617,7 +617,7 @@ namespace ImageGear.Formats.XMP
                         (item_T, strElementNamespacePrefix);
 
                     Core.ImGearMetadataTree stIP = item_T.Children.GetTree
-                        (ImGearXMPTagIDs.structFields);
+                        (ImGearXMPTagIDs.Struct);
                     if (stIP != null)
                     {
                         T element = this.ReadStructure<T>(stIP, strElementName);
@@ -635,7 +635,7 @@ namespace ImageGear.Formats.XMP
             NameAndValue[] listNameAndValue = this.ReadNameAndValues
                 (ipTree, strElementName);
 
-            element.a(listNameAndValue);
+            element.SetValues(listNameAndValue);
 
             return element;
         }
@@ -683,12 +683,12 @@ namespace ImageGear.Formats.XMP
                 for (int i = 0; i < value.Count; ++i)
                 {
                     Core.ImGearMetadataTree item_T = new Core.ImGearMetadataTree
-                        (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.li);
+                        (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.Item);
                     list_T.Children.Add(item_T);
 
                     NameAndValue[] nvL;
                     T element = value[i];
-                    nvL = element.a();
+                    nvL = element.GetValues();
                     this.SaveNameAndValues(item_T, strElementDefaultPrefix, strElementNamespaceURI, nvL);
                 }
             }
@@ -701,7 +701,7 @@ namespace ImageGear.Formats.XMP
         internal Core.ImGearMetadataTree GetTagNodeBy
             (string strSchemaNamespacePrefix, string strTagName)
         {
-            Core.ImGearMetadataTree rdf_Description = Metadata.Children
+            Core.ImGearMetadataTree rdf_Description = MetadataTree.Children
                 .GetTree(ImGearXMPTagIDs.Description);
             if (rdf_Description == null)
                 return null;
@@ -718,8 +718,8 @@ namespace ImageGear.Formats.XMP
         internal Core.ImGearMetadataTree GetTagNode
             (string strTag)
         {
-            Core.ImGearMetadataTree rdf_Description = Metadata
-                .GetTreeIfExist(new Core.IGMetadataTreeDesc[] {
+            Core.ImGearMetadataTree rdf_Description = MetadataTree
+                .EnsurePath(new Core.IGMetadataTreeDesc[] {
                     new Core.IGMetadataTreeDesc(ImGearMetadataFormats.XMP,
                         ImGearXMPTagIDs.Description),
                     new Core.IGMetadataTreeDesc(ImGearMetadataFormats.XMP,
@@ -729,7 +729,7 @@ namespace ImageGear.Formats.XMP
 
         internal void RemoveTag(string strTag)
         {
-            Core.ImGearMetadataTree rdf_Description = Metadata.Children
+            Core.ImGearMetadataTree rdf_Description = MetadataTree.Children
                 .GetTree(ImGearXMPTagIDs.Description);
             if (rdf_Description != null)
                 rdf_Description.Children.Remove(strTag);
@@ -748,7 +748,7 @@ namespace ImageGear.Formats.XMP
                 return null;
 
             Core.ImGearMetadataTree stIP = tagT.Children.GetTree
-                (ImGearXMPTagIDs.structFields);
+                (ImGearXMPTagIDs.Struct);
             if (stIP == null)
                 return null;
 
@@ -776,8 +776,8 @@ namespace ImageGear.Formats.XMP
                 {
                     string strTag = fieldT.Name.Substring(
                         strElementNamespacePrefix.Length + 1);
-                    Core.ImGearMetadataLeaf valL = fieldT.Children.GetLeaf
-                        (ImGearXMPTagIDs.structFieldValue);
+                    Core.ImGearMetadataLeaf valL = fieldT.Children.LookUpLeaf3
+                        (ImGearXMPTagIDs.Value);
 
                     if (valL != null)
                         listNameAndValue[i] = new NameAndValue
@@ -797,8 +797,8 @@ namespace ImageGear.Formats.XMP
         {
             string strTag = string.Format("{0}:{1}", strSchemaNamespacePrefix, strTagName);
 
-            Core.ImGearMetadataTree rdf_Description = Metadata
-                .GetTreeIfExist(new Core.IGMetadataTreeDesc[] {
+            Core.ImGearMetadataTree rdf_Description = MetadataTree
+                .EnsurePath(new Core.IGMetadataTreeDesc[] {
                     new Core.IGMetadataTreeDesc(ImGearMetadataFormats.XMP,
                         ImGearXMPTagIDs.Description) });
             rdf_Description.Children.Remove(strTag);
@@ -824,7 +824,7 @@ namespace ImageGear.Formats.XMP
                 strElementDefaultPrefix, strElementNamespaceURI);
 
             Core.ImGearMetadataTree structFieldsT = new Core.ImGearMetadataTree
-                (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.structFields);
+                (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.Struct);
 
             structFields.Children.Add(structFieldsT);
 
@@ -843,9 +843,9 @@ namespace ImageGear.Formats.XMP
 
                     Core.ImGearMetadataLeaf valL = new Core.ImGearMetadataLeaf
                         (ImGearMetadataFormats.XMP,
-                        (int)ImGearXMPTagIDs.structFieldValue,
+                        (int)ImGearXMPTagIDs.Value,
                         System.String.Copy(values[i].Value),
-                        ImGearNativeDataTypes.CSTRING, false);
+                        ImGearNativeDataTypes.STRING, false);
 
                     tagT.Children.Add(valL);
                 }
@@ -860,25 +860,25 @@ namespace ImageGear.Formats.XMP
         protected ImGearXMPFormatMetadata() :
             base(new Core.ImGearMetadataTree(ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.Global))
         {
-            Metadata.Name = NamespaceURI;
+            MetadataTree.Name = NamespaceURI;
 
             // Registers this schema's prefix and URI so that GetNamespacePrefix can resolve them
             // from the tree.
             Core.ImGearMetadataTree regT = new Core.ImGearMetadataTree
-                        (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.RegTagSet);
-            this.Metadata.Children.Add(regT);
+                        (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.Namespace);
+            this.MetadataTree.Children.Add(regT);
 
             Core.ImGearMetadataLeaf prefL = new Core.ImGearMetadataLeaf
                 (ImGearMetadataFormats.XMP,
-                (int)ImGearXMPTagIDs.NamespacePrefix,
+                (int)ImGearXMPTagIDs.Prefix,
                 this.DefaultNamespacePrefix,
-                ImGearNativeDataTypes.CSTRING, false);
+                ImGearNativeDataTypes.STRING, false);
 
             regT.Children.Add(prefL);
 
             prefL = new Core.ImGearMetadataLeaf(ImGearMetadataFormats.XMP,
-                (int)ImGearXMPTagIDs.NamespaceURI, this.NamespaceURI,
-                ImGearNativeDataTypes.CSTRING, false);
+                (int)ImGearXMPTagIDs.URI, this.NamespaceURI,
+                ImGearNativeDataTypes.STRING, false);
 
             regT.Children.Add(prefL);
         }
@@ -891,19 +891,19 @@ namespace ImageGear.Formats.XMP
             (string strSchemaNamespacePrefix, string strNamespaceURI)
         {
             Core.ImGearMetadataTree regT = new Core.ImGearMetadataTree
-                    (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.RegTagSet);
-            this.Metadata.Children.AddOrdered(regT);
+                    (ImGearMetadataFormats.XMP, (int)ImGearXMPTagIDs.Namespace);
+            this.MetadataTree.Children.AddOrdered(regT);
 
             Core.ImGearMetadataLeaf prefL = new Core.ImGearMetadataLeaf
                 (ImGearMetadataFormats.XMP,
-                (int)ImGearXMPTagIDs.NamespacePrefix, strSchemaNamespacePrefix,
-                ImGearNativeDataTypes.CSTRING, false);
+                (int)ImGearXMPTagIDs.Prefix, strSchemaNamespacePrefix,
+                ImGearNativeDataTypes.STRING, false);
 
             regT.Children.Add(prefL);
 
             prefL = new Core.ImGearMetadataLeaf(ImGearMetadataFormats.XMP,
-                (int)ImGearXMPTagIDs.NamespaceURI, strNamespaceURI,
-                ImGearNativeDataTypes.CSTRING, false);
+                (int)ImGearXMPTagIDs.URI, strNamespaceURI,
+                ImGearNativeDataTypes.STRING, false);
 
             regT.Children.Add(prefL);
         }

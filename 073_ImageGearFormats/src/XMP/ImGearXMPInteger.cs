@@ -13,7 +13,7 @@ namespace ImageGear.Formats.XMP
       public ImGearXMPInteger()
       {}
 
-      internal override void    a ( string s )
+      internal override void    SetValueFromString (string s )
       {
           // Throws on bad text or overflow. The field is left unchanged when it throws.
           intValue = int.Parse( s );

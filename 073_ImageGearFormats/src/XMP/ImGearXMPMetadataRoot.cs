@@ -30,7 +30,7 @@ namespace ImageGear.Formats.XMP
 		/// </summary>
 		public ImGearXMPMetadataRoot() : 
 			base(new ImGearMetadataTree(ImGearMetadataFormats.XMP, 
-				Convert.ToInt32(ImGearXMPTagIDs.XMP))) { }
+				Convert.ToInt32(ImGearXMPTagIDs.FORMAT))) { }
         #region Metadata shortcuts
 
         /// <summary>
@@ -41,10 +41,10 @@ namespace ImageGear.Formats.XMP
 			// Every namespace property reads through Parse on this root's MetadataTree and writes
 			// through Set on the same tree. Nothing is cached in this class, so the tree is the
 			// only state.
-			get { return ImGearBasicXMPMetadata.Parse(this.MetadataTree); }
+			get { return ImGearBasicXMPMetadata.GetSimplifiedRoot(this.MetadataTree); }
             // The setter hands the value to Set. An object returned by the getter is stored into
             // the tree only through this call.
-            set { ImGearBasicXMPMetadata.Set(this.MetadataTree, value); }
+            set { ImGearBasicXMPMetadata.SetSimplifiedRoot(this.MetadataTree, value); }
 		}
 
 
@@ -54,7 +54,7 @@ namespace ImageGear.Formats.XMP
         public ImGearDublinCoreXMPMetadata DublinCore
         {
 			// Reads and writes for this namespace go straight through the shared MetadataTree.
-			get { return ImGearDublinCoreXMPMetadata.Parse(this.MetadataTree); }
+			get { return ImGearDublinCoreXMPMetadata.Create(this.MetadataTree); }
             set { ImGearDublinCoreXMPMetadata.Set(this.MetadataTree, value); }
         }
 
@@ -87,11 +87,11 @@ namespace ImageGear.Formats.XMP
 			get 
 			{ 
 				// Reads and writes for this namespace go straight through the shared MetadataTree.
-				return ImGearRightsManagementXMPMetadata.Parse(this.MetadataTree); 
+				return ImGearRightsManagementXMPMetadata.GetSimplifiedRoot(this.MetadataTree); 
 			}
             set 
             { 
-                ImGearRightsManagementXMPMetadata.Set(this.MetadataTree, value); 
+                ImGearRightsManagementXMPMetadata.SetSimplifiedRoot(this.MetadataTree, value); 
             }
         }
 
@@ -103,11 +103,11 @@ namespace ImageGear.Formats.XMP
         {
 			get 
 			{ 
-				return ImGearBasicJobTicketXMPMetadata.Parse(this.MetadataTree); 
+				return ImGearBasicJobTicketXMPMetadata.GetFromRoot(this.MetadataTree); 
 			}
             set 
             { 
-                ImGearBasicJobTicketXMPMetadata.Set(this.MetadataTree, value); 
+                ImGearBasicJobTicketXMPMetadata.SetInRoot(this.MetadataTree, value); 
             }
         }
 
@@ -135,11 +135,11 @@ namespace ImageGear.Formats.XMP
         {
 			get 
 			{ 
-				return ImGearDynamicMediaXMPMetadata.Parse(this.MetadataTree); 
+				return ImGearDynamicMediaXMPMetadata.From(this.MetadataTree); 
 			}
             set 
             { 
-                ImGearDynamicMediaXMPMetadata.Set(this.MetadataTree, value); 
+                ImGearDynamicMediaXMPMetadata.Assign(this.MetadataTree, value); 
             }
         }
 
@@ -151,11 +151,11 @@ namespace ImageGear.Formats.XMP
         {
 			get 
 			{ 
-				return ImGearPhotoshopXMPMetadata.Parse(this.MetadataTree); 
+				return ImGearPhotoshopXMPMetadata.GetFromRoot(this.MetadataTree); 
 			}
             set 
             { 
-                ImGearPhotoshopXMPMetadata.Set(this.MetadataTree, value); 
+                ImGearPhotoshopXMPMetadata.SetInRoot(this.MetadataTree, value); 
             }
         }
 
@@ -185,11 +185,11 @@ namespace ImageGear.Formats.XMP
 			get 
 			{ 
 				// Reads and writes for this namespace go straight through the shared MetadataTree.
-				return ImGearEXIFXMPMetadata.Parse(this.MetadataTree);
+				return ImGearEXIFXMPMetadata.FromRootMetadataTree(this.MetadataTree);
 			}
 			set 
 			{ 
-				ImGearEXIFXMPMetadata.Set(this.MetadataTree, value); 
+				ImGearEXIFXMPMetadata.SetRootMetadataTree(this.MetadataTree, value); 
 			}
 		}
 
@@ -201,11 +201,11 @@ namespace ImageGear.Formats.XMP
 		{
 			get 
 			{
-				return ImGearEXIFAuxXMPMetadata.Parse(this.MetadataTree);
+				return ImGearEXIFAuxXMPMetadata.GetFromRoot(this.MetadataTree);
 			}
 			set 
 			{ 
-				ImGearEXIFAuxXMPMetadata.Set(this.MetadataTree, value); 
+				ImGearEXIFAuxXMPMetadata.SetInRoot(this.MetadataTree, value); 
 			}
 		}
 
@@ -217,11 +217,11 @@ namespace ImageGear.Formats.XMP
         {
 			get 
 			{ 
-				return ImGearPagedTextXMPMetadata.Parse(this.MetadataTree); 
+				return ImGearPagedTextXMPMetadata.GetPagedTextXMPMetadata(this.MetadataTree); 
 			}
             set 
             { 
-                ImGearPagedTextXMPMetadata.Set(this.MetadataTree, value); 
+                ImGearPagedTextXMPMetadata.SetPagedTextXMPMetadata(this.MetadataTree, value); 
             }
         }
 
@@ -234,11 +234,11 @@ namespace ImageGear.Formats.XMP
 			get 
 			{ 
 				// Reads and writes for this namespace go straight through the shared MetadataTree.
-				return ImGearIPTC4XMPCoreMetadata.Parse(this.MetadataTree); 
+				return ImGearIPTC4XMPCoreMetadata.From(this.MetadataTree); 
 			}
             set 
             { 
-                ImGearIPTC4XMPCoreMetadata.Set(this.MetadataTree, value); 
+                ImGearIPTC4XMPCoreMetadata.Assign(this.MetadataTree, value); 
             }
         }
 
@@ -257,7 +257,7 @@ namespace ImageGear.Formats.XMP
 		/// This internal method clones current accessor object.
 		/// </summary>
 		/// <returns>New accessor object that is the copy of the original one.</returns>
-		internal override ImGearFormatMetadata Clone() 
+		internal override ImGearFormatMetadata CloneMetadata() 
 		{
 			// Clone is called through ImGearMetadataNode, and the result is cast back with "as".
 			// If the clone is not an ImGearMetadataTree, the new accessor gets a null tree. The

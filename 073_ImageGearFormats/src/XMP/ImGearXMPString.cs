@@ -17,7 +17,7 @@ namespace ImageGear.Formats.XMP
 
         /* Internal */
 
-        internal override void Set(string value)
+        internal override void SetValueFromString(string value)
         {
             _value = value;
         }

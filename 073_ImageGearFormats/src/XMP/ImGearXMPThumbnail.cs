@@ -34,7 +34,7 @@ namespace ImageGear.Formats.XMP
                 return null;
             }
         }
-        internal override void ParseValue(string value)
+        internal override void SetValueFromString(string value)
         {
 
         }

@@ -26,7 +26,7 @@ namespace ImageGear.Formats.XMP.EXIF
         {
         }
 
-        internal ImGearXMPCFAPattern(BCD[] datas)
+        internal ImGearXMPCFAPattern(NameAndValue[] datas)
             : base(datas)
         {
         }
@@ -62,7 +62,7 @@ namespace ImageGear.Formats.XMP.EXIF
 
         #endregion
 
-        internal override void SD(string field)
+        internal override void SetValueFromString(string field)
         {
         }
 
@@ -70,34 +70,34 @@ namespace ImageGear.Formats.XMP.EXIF
         /// Reads the pattern size and values by name. Unknown names are ignored and duplicates
         /// overwrite earlier ones. Columns times Rows is not checked against the number of values.
         /// </summary>
-        internal override void SD(BCD[] datas)
+        internal override void SetValues(NameAndValue[] datas)
         {
             for (int i = 0; i < datas.Length; i++)
             {
-                string name = datas[i].A;
+                string name = datas[i].Name;
                 // These keys are shared with the other EXIF structures here, so the same entry
                 // names mean columns and rows across them.
                 if (name == ICD.B(1))
-                    columns = ImGearXMPInteger.UD(datas[i].B);
+                    columns = ImGearXMPInteger.FromString(datas[i].Value);
                 else if (name == ICD.B(16))
-                    rows = ImGearXMPInteger.UD(datas[i].B);
+                    rows = ImGearXMPInteger.FromString(datas[i].Value);
                 else if (name == ICD.B(36))
-                    values = ImGearXMPSeq<ImGearXMPInteger>.D(datas[i].B);
+                    values = ImGearXMPSeq<ImGearXMPInteger>.Parse(datas[i].Value);
             }
         }
 
         /// <summary>
         /// Emits only the set fields. With nothing set it returns null, not an empty array.
         /// </summary>
-        internal override BCD[] TD()
+        internal override NameAndValue[] GetValues()
         {
-            List<BCD> list = new List<BCD>();
+            List<NameAndValue> list = new List<NameAndValue>();
             if (this.columns != null)
-                list.Add(new BCD(ICD.B(1), this.columns.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(1), this.columns.Value.ToString()));
             if (this.rows != null)
-                list.Add(new BCD(ICD.B(16), this.rows.ToString()));
+                list.Add(new NameAndValue(ICD.B(16), this.rows.ToString()));
             if (this.values != null)
-                list.Add(new BCD(ICD.B(36), this.values.ToString()));
+                list.Add(new NameAndValue(ICD.B(36), this.values.ToString()));
 
             if (list.Count > 0)
                 return list.ToArray();

@@ -23,7 +23,7 @@ namespace ImageGear.Formats.XMP.EXIF
         {
         }
 
-        internal ImGearXMPDeviceSettings(BCD[] datas)
+        internal ImGearXMPDeviceSettings(NameAndValue[] datas)
             : base(datas)
         {
         }
@@ -59,7 +59,7 @@ namespace ImageGear.Formats.XMP.EXIF
 
         #endregion
 
-        internal override void SD(string field)
+        internal override void SetValueFromString(string field)
         {
         }
 
@@ -67,18 +67,18 @@ namespace ImageGear.Formats.XMP.EXIF
         /// Reads the settings table by name. Unknown names are ignored and the last duplicate wins.
         /// No check ties the Settings count to Columns times Rows.
         /// </summary>
-        internal override void SD(BCD[] datas)
+        internal override void SetValues(NameAndValue[] datas)
         {
             for (int i = 0; i < datas.Length; i++)
             {
-                string name = datas[i].A;
+                string name = datas[i].Name;
                 // The keys must match those written in TD for the round trip to hold.
                 if (name == ICD.B(1))
-                    columns = ImGearXMPInteger.UD(datas[i].B);
+                    columns = ImGearXMPInteger.FromString(datas[i].Value);
                 else if (name == ICD.B(16))
-                    rows = ImGearXMPInteger.UD(datas[i].B);
+                    rows = ImGearXMPInteger.FromString(datas[i].Value);
                 else if (name == ICD.B(120))
-                    settings = ImGearXMPSeq<ImGearXMPString>.D(datas[i].B);
+                    settings = ImGearXMPSeq<ImGearXMPString>.Parse(datas[i].Value);
             }
         }
 
@@ -86,15 +86,15 @@ namespace ImageGear.Formats.XMP.EXIF
         /// Writes only the non-null fields, in declaration order. With nothing set it returns null,
         /// which callers must handle.
         /// </summary>
-        internal override BCD[] TD()
+        internal override NameAndValue[] GetValues()
         {
-            List<BCD> list = new List<BCD>();
+            List<NameAndValue> list = new List<NameAndValue>();
             if (this.columns != null)
-                list.Add(new BCD(ICD.B(1), this.columns.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(1), this.columns.Value.ToString()));
             if (this.rows != null)
-                list.Add(new BCD(ICD.B(16), this.rows.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(16), this.rows.Value.ToString()));
             if (this.settings != null)
-                list.Add(new BCD(ICD.B(120), this.settings.ToString()));
+                list.Add(new NameAndValue(ICD.B(120), this.settings.ToString()));
 
             if (list.Count > 0)
                 return list.ToArray();

@@ -26,7 +26,7 @@ namespace ImageGear.Formats.XMP.EXIF
         {
         }
 
-        internal ImGearXMPFlash(BCD[] datas)
+        internal ImGearXMPFlash(NameAndValue[] datas)
             : base(datas)
         {
         }
@@ -80,7 +80,7 @@ namespace ImageGear.Formats.XMP.EXIF
 
         #endregion
 
-        internal override void SD(string field)
+        internal override void SetValueFromString(string field)
         {
         }
 
@@ -89,23 +89,23 @@ namespace ImageGear.Formats.XMP.EXIF
         /// repeated name the last occurrence wins. Fields with no matching entry keep their
         /// previous value, which is null for a fresh instance.
         /// </summary>
-        internal override void SD(BCD[] datas)
+        internal override void SetValues(NameAndValue[] datas)
         {
             for (int i = 0; i < datas.Length; i++)
             {
-                string name = datas[i].A;
+                string name = datas[i].Name;
                 // Keys must stay in step with those in TD so that write followed by read restores
                 // the same fields.
                 if (name == ICD.B(49))
-                    fired = ImGearXMPBoolean.UD(datas[i].B);
+                    fired = ImGearXMPBoolean.FromString(datas[i].Value);
                 else if (name == ICD.B(60))
-                    returnMode = ImGearXMPEnum<ImGearEXIFFlashReturn>.UD(datas[i].B);
+                    returnMode = ImGearXMPEnum<ImGearEXIFFlashReturn>.FromString(datas[i].Value);
                 else if (name == ICD.B(73))
-                    mode = ImGearXMPEnum<ImGearEXIFFlashMode>.UD(datas[i].B);
+                    mode = ImGearXMPEnum<ImGearEXIFFlashMode>.FromString(datas[i].Value);
                 else if (name == ICD.B(82))
-                    function = ImGearXMPBoolean.UD(datas[i].B);
+                    function = ImGearXMPBoolean.FromString(datas[i].Value);
                 else if (name == ICD.B(99))
-                    redEyeMode = ImGearXMPBoolean.UD(datas[i].B);
+                    redEyeMode = ImGearXMPBoolean.FromString(datas[i].Value);
             }
         }
 
@@ -113,19 +113,19 @@ namespace ImageGear.Formats.XMP.EXIF
         /// Writes only the flash fields that are set, in declaration order, using each value's text
         /// form. Reading that text back relies on the UD parsers accepting what ToString produces.
         /// </summary>
-        internal override BCD[] TD()
+        internal override NameAndValue[] GetValues()
         {
-            List<BCD> list = new List<BCD>();
+            List<NameAndValue> list = new List<NameAndValue>();
             if (this.fired != null)
-                list.Add(new BCD(ICD.B(49), this.fired.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(49), this.fired.Value.ToString()));
             if (this.returnMode != null)
-                list.Add(new BCD(ICD.B(60), this.returnMode.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(60), this.returnMode.Value.ToString()));
             if (this.mode != null)
-                list.Add(new BCD(ICD.B(73), this.mode.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(73), this.mode.Value.ToString()));
             if (this.function != null)
-                list.Add(new BCD(ICD.B(82), this.function.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(82), this.function.Value.ToString()));
             if (this.redEyeMode != null)
-                list.Add(new BCD(ICD.B(99), this.redEyeMode.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(99), this.redEyeMode.Value.ToString()));
 
             // Returns null instead of an empty array when no field is set. Callers must treat null
             // as "nothing to write".

@@ -79,7 +79,7 @@ namespace ImageGear.Formats.XMP.EXIF
 
         #endregion
 
-        internal override void SD(string field)
+        internal override void SetValueFromString(string field)
         {
         }
     }

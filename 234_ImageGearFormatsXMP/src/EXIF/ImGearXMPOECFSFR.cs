@@ -24,7 +24,7 @@ namespace ImageGear.Formats.XMP.EXIF
         {
         }
 
-        internal ImGearXMPOECFSFR(BCD[] datas)
+        internal ImGearXMPOECFSFR(NameAndValue[] datas)
             : base(datas)
         {
         }
@@ -69,7 +69,7 @@ namespace ImageGear.Formats.XMP.EXIF
 
         #endregion
 
-        internal override void SD(string field)
+        internal override void SetValueFromString(string field)
         {
         }
 
@@ -77,37 +77,37 @@ namespace ImageGear.Formats.XMP.EXIF
         /// Fills fields from named entries. Unknown names are ignored, and a repeated name
         /// overwrites the earlier value, so the last entry wins. A null array throws.
         /// </summary>
-        internal override void SD(BCD[] datas)
+        internal override void SetValues(NameAndValue[] datas)
         {
             for (int i = 0; i < datas.Length; i++)
             {
-                string name = datas[i].A;
+                string name = datas[i].Name;
                 // The same ICD.B keys are used in TD, so a structure written by TD can be read
                 // back here. Changing a key on one side only breaks that round trip.
                 if (name == ICD.B(1))
-                    columns = ImGearXMPInteger.UD(datas[i].B);
+                    columns = ImGearXMPInteger.FromString(datas[i].Value);
                 else if (name == ICD.B(16))
-                    rows = ImGearXMPInteger.UD(datas[i].B);
+                    rows = ImGearXMPInteger.FromString(datas[i].Value);
                 else if (name == ICD.B(25))
-                    names = ImGearXMPSeq<ImGearXMPString>.D(datas[i].B);
+                    names = ImGearXMPSeq<ImGearXMPString>.Parse(datas[i].Value);
                 else if (name == ICD.B(36))
-                    values = ImGearXMPSeq<ImGearXMPRational>.D(datas[i].B);
+                    values = ImGearXMPSeq<ImGearXMPRational>.Parse(datas[i].Value);
             }
         }
 
-        internal override BCD[] TD()
+        internal override NameAndValue[] GetValues()
         {
             // Emits one entry per non-null field, in field order. Unset fields are left out rather
             // than written as empty.
-            List<BCD> list = new List<BCD>();
+            List<NameAndValue> list = new List<NameAndValue>();
             if (this.columns != null)
-                list.Add(new BCD(ICD.B(1), this.columns.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(1), this.columns.Value.ToString()));
             if (this.rows != null)
-                list.Add(new BCD(ICD.B(16), this.rows.Value.ToString()));
+                list.Add(new NameAndValue(ICD.B(16), this.rows.Value.ToString()));
             if (this.names != null)
-                list.Add(new BCD(ICD.B(25), this.names.ToString()));
+                list.Add(new NameAndValue(ICD.B(25), this.names.ToString()));
             if (this.values != null)
-                list.Add(new BCD(ICD.B(36), this.values.ToString()));
+                list.Add(new NameAndValue(ICD.B(36), this.values.ToString()));
 
             // An empty structure yields null, not an empty array, so callers must check for null
             // before iterating.

@@ -33,12 +33,12 @@ namespace ImageGear.Formats.XMP.PagedText
     private static string xmpClass = "PagedText";
     private static string xmpNamespace = "http://ns.adobe.com/xap/1.0/t/pg/";
 
-    internal override string XmpClass
+    internal override string DefaultNamespacePrefix
     {
       get { return xmpClass; }
     }
 
-    internal override string XmpNamespace
+    internal override string NamespaceURI
     {
       get { return xmpNamespace; }
     }
@@ -47,15 +47,15 @@ namespace ImageGear.Formats.XMP.PagedText
     internal static ImGearPagedTextXMPMetadata GetPagedTextXMPMetadata(ImGearMetadataTree srcMetaTree)
     {
       // Lookup uses the class name "PagedText", so at most one such child is expected per parent.
-      ImGearMetadataTree pagedTextMetaTree = srcMetaTree.Children.Contains(xmpClass);
+      ImGearMetadataTree pagedTextMetaTree = srcMetaTree.Children.GetTree(xmpClass);
       if (pagedTextMetaTree != null)
       {
-        // Replaces a missing or foreign Format with this wrapper and caches it on the node.
-        if (pagedTextMetaTree.Format == null || !(pagedTextMetaTree.Format is ImGearPagedTextXMPMetadata))
+        // Replaces a missing or foreign cached accessor with this wrapper and caches it on the node.
+        if (pagedTextMetaTree.ExtraData == null || !(pagedTextMetaTree.ExtraData is ImGearPagedTextXMPMetadata))
         {
-          pagedTextMetaTree.Format = new ImGearPagedTextXMPMetadata(pagedTextMetaTree);
+          pagedTextMetaTree.ExtraData = new ImGearPagedTextXMPMetadata(pagedTextMetaTree);
         }
-        return pagedTextMetaTree.Format as ImGearPagedTextXMPMetadata;
+        return pagedTextMetaTree.ExtraData as ImGearPagedTextXMPMetadata;
       }
       else return null;
     }
@@ -64,9 +64,9 @@ namespace ImageGear.Formats.XMP.PagedText
     internal static void SetPagedTextXMPMetadata(ImGearMetadataTree destMetaTree, ImGearPagedTextXMPMetadata pagedTextMeta)
     {
       // Rejects a tree under any other name before the destination is changed.
-      if (pagedTextMeta != null && pagedTextMeta.MetaTree.Name != xmpClass)
+      if (pagedTextMeta != null && pagedTextMeta.MetadataTree.Name != xmpClass)
       {
-        ImGearException.ThrowError(ImGearErrorCodes.IMG_RIT_GEAR_EXC_ILLEGAL_ARG_VALUE, "XMP");
+        ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "XMP");
       }
       // The existing node is removed first, so at most one "PagedText" child remains. Null only
       // deletes it.
@@ -76,7 +76,7 @@ namespace ImageGear.Formats.XMP.PagedText
       {
         // The passed tree itself is attached, so later edits through pagedTextMeta reach the
         // destination.
-        int index = destMetaTree.Children.Add(pagedTextMeta.MetaTree);
+        int index = destMetaTree.Children.Add(pagedTextMeta.MetadataTree);
       }
     }
 
@@ -87,34 +87,34 @@ namespace ImageGear.Formats.XMP.PagedText
     public ImGearXMPDimensions MaxPageSize
     {
       get { return GetDimensions(global::A.ICD.B(2690)); }
-      set { SetDimensions(global::A.ICD.B(2690), value); }
+      set { SetValue(global::A.ICD.B(2690), value); }
     }
 
     public ImGearXMPInteger NPages
     {
       get { return GetInteger(global::A.ICD.B(2713)); }
-      set { SetInteger(global::A.ICD.B(2713), value); }
+      set { SetValue(global::A.ICD.B(2713), value); }
     }
 
     public ImGearXMPBag<ImGearXMPFont> Fonts
     {
       // The get passes two names and the set passes three. Fonts and Colorants share the first
       // name (2726), and each has its own element name.
-      get { return GetStructBag<ImGearXMPFont>(global::A.ICD.B(2726), global::A.ICD.B(2741)); }
-      set { SetStructBag<ImGearXMPFont>(global::A.ICD.B(2726), global::A.ICD.B(2816), global::A.ICD.B(2741), value); }
+      get { return GetStructureBag<ImGearXMPFont>(global::A.ICD.B(2726), global::A.ICD.B(2741)); }
+      set { SaveArraysBy<ImGearXMPFont>(global::A.ICD.B(2726), global::A.ICD.B(2816), global::A.ICD.B(2741), value); }
     }
 
     public ImGearXMPSeq<ImGearXMPColorant> Colorants
     {
       // An ordered sequence, unlike Fonts, which is an unordered bag.
-      get { return GetStructSeq<ImGearXMPColorant>(global::A.ICD.B(2726), global::A.ICD.B(2827)); }
-      set { SetStructSeq<ImGearXMPColorant>(global::A.ICD.B(2726), global::A.ICD.B(2888), global::A.ICD.B(2827), value); }
+      get { return GetStructureSeq<ImGearXMPColorant>(global::A.ICD.B(2726), global::A.ICD.B(2827)); }
+      set { SaveArraysBy<ImGearXMPColorant>(global::A.ICD.B(2726), global::A.ICD.B(2888), global::A.ICD.B(2827), value); }
     }
 
     public ImGearXMPSeq<ImGearXMPString> PlateNames
     {
       get { return GetStringSeq(global::A.ICD.B(2897)); }
-      set { SetStringSeq(global::A.ICD.B(2897), value); }
+      set { SetValue(global::A.ICD.B(2897), value); }
     }
 
     #endregion

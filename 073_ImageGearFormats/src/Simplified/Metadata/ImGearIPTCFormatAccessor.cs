@@ -6,7 +6,7 @@ namespace ImageGear.Formats.Simplified.Metadata
 {
     /// === Internal Stuff ===
 
-    internal class ImGearIPTCFormatAccessor : ImGearMetadataFormatAccessor
+    internal class ImGearIPTCFormatAccessor : App.Metadata.IMetadataAccessor
     {
         /// <summary>
         /// Numeric id of the IPTC metadata format, cast to ImGearMetadataFormats by the Format
@@ -24,14 +24,14 @@ namespace ImageGear.Formats.Simplified.Metadata
             if(head.Child == null)
                 return null;
 
-            tree = ImGearMetadataAccessHelper.GetSimplifiedRoot(head);
+            tree = App.Core.MetadataSerializer.FindMetadataTree(head);
             if(tree != null)
             {
                 // The tree caches one accessor; a cached accessor of any other type is replaced so
                 // the returned object is always an ImGearIPTCMetadata bound to this tree.
-                if(tree.SimplifiedAccessor == null || !(tree.SimplifiedAccessor is ImGearIPTCMetadata))
-                    tree.SimplifiedAccessor = new ImGearIPTCMetadata(tree);
-                return tree.SimplifiedAccessor as ImGearIPTCMetadata;
+                if(tree.ExtraData == null || !(tree.ExtraData is ImGearIPTCMetadata))
+                    tree.ExtraData = new ImGearIPTCMetadata(tree);
+                return tree.ExtraData as ImGearIPTCMetadata;
             }
             return null;
         }
@@ -42,8 +42,8 @@ namespace ImageGear.Formats.Simplified.Metadata
 
             // A null accessor passes a null tree, which asks the helper to clear the record from
             // the head.
-            newTree = (accessor != null) ? accessor.Tree : null;
-            ImGearMetadataAccessHelper.SetSimplifiedRoot(head, newTree);
+            newTree = (accessor != null) ? accessor.MetadataTree : null;
+            App.Core.MetadataSerializer.SetMetadataTree(head, newTree);
         }
 
         public ImGearMetadataFormats Format

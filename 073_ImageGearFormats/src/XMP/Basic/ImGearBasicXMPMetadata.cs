@@ -82,14 +82,14 @@ namespace ImageGear.Formats.XMP.Basic
 
             // The schema record is found by its namespace name among the children of the given
             // tree.
-            tChild = metadataTree.Children.Find(_simplifiedRootName);
+            tChild = metadataTree.Children.GetTree(_simplifiedRootName);
             if(tChild != null)
             {
                 // Reuse the cached accessor only if it already has this type; otherwise replace it
                 // so the cast below never yields null.
-                if(tChild.SimplifiedAccessor == null || !(tChild.SimplifiedAccessor is ImGearBasicXMPMetadata))
-                    tChild.SimplifiedAccessor = new ImGearBasicXMPMetadata(tChild);
-                return tChild.SimplifiedAccessor as ImGearBasicXMPMetadata;
+                if(tChild.ExtraData == null || !(tChild.ExtraData is ImGearBasicXMPMetadata))
+                    tChild.ExtraData = new ImGearBasicXMPMetadata(tChild);
+                return tChild.ExtraData as ImGearBasicXMPMetadata;
             }
             return null;
         }
@@ -98,7 +98,7 @@ namespace ImageGear.Formats.XMP.Basic
         {
             // Only a tree named after this schema's namespace may be attached, so a later lookup
             // by that name finds it again.
-            if(accessor != null && ((ImGearMetadataNode)accessor.Tree).Name != _simplifiedRootName)
+            if(accessor != null && ((ImGearMetadataNode)accessor.MetadataTree).Name != _simplifiedRootName)
                 ImGearException.ThrowError(_treeMismatchError, "Name of the metadata tree does not match the simplified accessor.");
 
             /* Remove from head */
@@ -106,7 +106,7 @@ namespace ImageGear.Formats.XMP.Basic
 
             /* Add XMP Record back to head */
             if(accessor != null)
-                metadataTree.Children.Add((ImGearMetadataNode)accessor.Tree);
+                metadataTree.Children.Add((ImGearMetadataNode)accessor.MetadataTree);
         }
 
         private static string _simplifiedRootName = "http://ns.adobe.com/xap/1.0/";
@@ -132,19 +132,19 @@ namespace ImageGear.Formats.XMP.Basic
             foreach(ImGearBasicXMPIdentifier obj in value)
             {
                 /* Create new li tree for the item. */
-                liTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.li);
+                liTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.Item);
                 identifiersTree.Children.Add((ImGearMetadataNode)liTree);
 
                 /* Qualifier has info, need to create the qualifier context and for adding scheme construct */
                 if(obj.SchemeQualifier != null)
                 {
                     /* Create qualifier tree for holding the namespace and element construct */
-                    qualTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.qualifier);
+                    qualTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.Qualifier);
 
                     /* Create a leaf for holding the declaration of namespace */
                     qualLeaf = new ImGearMetadataLeaf(
                         _metadataFormat,
-                        (int)ImGearXMPTagIDs.name,
+                        (int)ImGearXMPTagIDs.Name,
                         xmpQualNamespacePrefix,
                         _stringDataType,
                         false
@@ -153,7 +153,7 @@ namespace ImageGear.Formats.XMP.Basic
                     /* Create a leaf for holding the namespace URI */
                     qualURILeaf = new ImGearMetadataLeaf(
                         _metadataFormat,
-                        (int)ImGearXMPTagIDs.uri,
+                        (int)ImGearXMPTagIDs.URI,
                         xmpQualNamespaceUri,
                         _stringDataType,
                         false
@@ -170,7 +170,7 @@ namespace ImageGear.Formats.XMP.Basic
                 /* Create a leaf holding the value, add it to liTree. */
                 valueLeaf = new ImGearMetadataLeaf(
                     _metadataFormat,
-                    (int)ImGearXMPTagIDs.value,
+                    (int)ImGearXMPTagIDs.Value,
                     string.Copy(obj.Value),
                     _stringDataType,
                     false
@@ -181,15 +181,15 @@ namespace ImageGear.Formats.XMP.Basic
                 // GetIdentifiers reads it.
                 if(obj.SchemeQualifier != null)
                 {
-                    schemeQualTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.structure);
+                    schemeQualTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.Struct);
                     liTree.Children.Add((ImGearMetadataNode)schemeQualTree);
 
-                    schemeQualRDFTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.element, xmpQualSchemeName);
+                    schemeQualRDFTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.Property, xmpQualSchemeName);
                     schemeQualTree.Children.Add((ImGearMetadataNode)schemeQualRDFTree);
                     schemeQualRDFTree.Children.Add(
                         new ImGearMetadataLeaf(
                         _metadataFormat,
-                        (int)ImGearXMPTagIDs.value,
+                        (int)ImGearXMPTagIDs.Value,
                         string.Copy(obj.SchemeQualifier),
                         _stringDataType,
                         false
@@ -217,10 +217,10 @@ namespace ImageGear.Formats.XMP.Basic
             relativeTagPath = string.Format("{0}:{1}", schemaNamespacePrefix, name);
 
             /* Get the root tree that stores the XMP data */
-            rootTree = Tree;
+            rootTree = MetadataTree;
 
             /* Get the desc tree */
-            descTree = rootTree.Find(new IGMetadataTreeDesc[] {
+            descTree = rootTree.EnsurePath(new IGMetadataTreeDesc[] {
                 new IGMetadataTreeDesc(_metadataFormat, ImGearXMPTagIDs.Namespace) });
 
             /* If the value is null, then it is a request to delete */
@@ -232,14 +232,14 @@ namespace ImageGear.Formats.XMP.Basic
             }
 
             /* Get the tag tree */
-            descTree = descTree.Find(new IGMetadataTreeDesc[] {
-                new IGMetadataTreeDesc(_metadataFormat, ImGearXMPTagIDs.Element, relativeTagPath) });
+            descTree = descTree.EnsurePath(new IGMetadataTreeDesc[] {
+                new IGMetadataTreeDesc(_metadataFormat, ImGearXMPTagIDs.Property, relativeTagPath) });
 
             /* Remove any previous structure */
-            descTree.Children.Remove((int)ImGearXMPTagIDs.bag);
+            descTree.Children.Remove((int)ImGearXMPTagIDs.Bag);
 
             /* Create a new bag tree to store data */
-            bagTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.bag);
+            bagTree = new ImGearMetadataTree(_metadataFormat, (int)ImGearXMPTagIDs.Bag);
             descTree.Children.Add((ImGearMetadataNode)bagTree);
 
             /* Call helper to set all data inside the bag */
@@ -257,12 +257,12 @@ namespace ImageGear.Formats.XMP.Basic
             QualifiedString[] identifiers;
 
             /* Get the desc tree */
-            descTree = GetDescriptionTree(schemaNamespacePrefix, name);
+            descTree = GetTagNodeBy(schemaNamespacePrefix, name);
             if(descTree == null)
                 return null;
 
             /* Get the bag tree */
-            bagTree = descTree.Children.Find(ImGearXMPTagIDs.bag);
+            bagTree = descTree.Children.GetTree(ImGearXMPTagIDs.Bag);
             if(bagTree == null)
                 return null;
 
@@ -274,21 +274,21 @@ namespace ImageGear.Formats.XMP.Basic
                 // Every bag child is assumed to be a tree; a leaf here would make item null and
                 // the next line throw.
                 ImGearMetadataTree item = bagTree.Children[i] as ImGearMetadataTree;
-                ImGearMetadataLeaf valueLeaf = item.Children.Find(ImGearXMPTagIDs.value);
+                ImGearMetadataLeaf valueLeaf = item.Children.LookUpLeaf3(ImGearXMPTagIDs.Value);
                 if (valueLeaf != null)
                 {
                     // Items without a value leaf leave the slot's Value null.
                     identifiers[i].Value = string.Copy(valueLeaf.Data as string);
                 }
-                ImGearMetadataTree qualifierStructureTree = item.Children.Find(ImGearXMPTagIDs.structure);
+                ImGearMetadataTree qualifierStructureTree = item.Children.GetTree(ImGearXMPTagIDs.Struct);
                 // The scheme is read from the first element inside the item's structure, the same
                 // layout SetIdentifiers writes.
                 if (qualifierStructureTree != null && qualifierStructureTree.Children.Count > 0)
                 {
-                    ImGearMetadataTree qualifierElementTree = qualifierStructureTree.Children.Find(ImGearXMPTagIDs.element);
+                    ImGearMetadataTree qualifierElementTree = qualifierStructureTree.Children.GetTree(ImGearXMPTagIDs.Property);
                     if (qualifierElementTree != null)
                     {
-                        ImGearMetadataLeaf qlaifierValueLeaf = qualifierElementTree.Children.Find(ImGearXMPTagIDs.value);
+                        ImGearMetadataLeaf qlaifierValueLeaf = qualifierElementTree.Children.LookUpLeaf3(ImGearXMPTagIDs.Value);
                         if (qlaifierValueLeaf != null)
                         {
                             identifiers[i].Qualifier = string.Copy(qlaifierValueLeaf.Data as string);
@@ -344,11 +344,11 @@ namespace ImageGear.Formats.XMP.Basic
         {
             get
             {
-                return GetBagProperty("Advisory");
+                return GetStringBag("Advisory");
             }
             set
             {
-                SetTree("Advisory", value);
+                SetValue("Advisory", value);
             }
         }
 
@@ -356,11 +356,11 @@ namespace ImageGear.Formats.XMP.Basic
         {
             get
             {
-                return GetTextProperty("BaseURL");
+                return GetString("BaseURL");
             }
             set
             {
-                SetTree("BaseURL", value);
+                SetValue("BaseURL", value);
             }
         }
 
@@ -368,11 +368,11 @@ namespace ImageGear.Formats.XMP.Basic
         {
             get
             {
-                return GetDateProperty("CreateDate");
+                return GetDate("CreateDate");
             }
             set
             {
-                SetTree("CreateDate", value);
+                SetValue("CreateDate", value);
             }
         }
 
@@ -380,11 +380,11 @@ namespace ImageGear.Formats.XMP.Basic
         {
             get
             {
-                return GetTextProperty("CreatorTool");
+                return GetString("CreatorTool");
             }
             set
             {
-                SetTree("CreatorTool", value);
+                SetValue("CreatorTool", value);
             }
         }
         
@@ -404,11 +404,11 @@ namespace ImageGear.Formats.XMP.Basic
         {
             get
             {
-                return GetTextProperty("Label");
+                return GetString("Label");
             }
             set
             {
-                SetTree("Label", value);
+                SetValue("Label", value);
             }
         }
 
@@ -416,11 +416,11 @@ namespace ImageGear.Formats.XMP.Basic
         {
             get
             {
-                return GetDateProperty("MetadataDate");
+                return GetDate("MetadataDate");
             }
             set
             {
-                SetTree("MetadataDate", value);
+                SetValue("MetadataDate", value);
             }
         }
 
@@ -428,11 +428,11 @@ namespace ImageGear.Formats.XMP.Basic
         {
             get
             {
-                return GetDateProperty("ModifyDate");
+                return GetDate("ModifyDate");
             }
             set
             {
-                SetTree("ModifyDate", value);
+                SetValue("ModifyDate", value);
             }
         }
 
@@ -440,11 +440,11 @@ namespace ImageGear.Formats.XMP.Basic
         {
             get
             {
-                return GetTextProperty("Nickname");
+                return GetString("Nickname");
             }
             set
             {
-                SetTree("Nickname", value);
+                SetValue("Nickname", value);
             }
         }
 
@@ -452,11 +452,11 @@ namespace ImageGear.Formats.XMP.Basic
         {
             get
             {
-                return GetIntegerProperty("Rating");
+                return GetInteger("Rating");
             }
             set
             {
-                SetTree("Rating", value);
+                SetValue("Rating", value);
             }
         }
 

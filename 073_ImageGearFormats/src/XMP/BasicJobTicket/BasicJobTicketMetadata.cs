@@ -68,7 +68,7 @@ namespace ImageGear.Formats.XMP.BasicJobTicket
 		/// <summary>
 		/// Job structures carry no instance ID, so this is deliberately a no-op.
 		/// </summary>
-		internal override void a(string instanceID)
+		internal override void SetValueFromString(string instanceID)
 		{
 			return;
 		}
@@ -83,7 +83,7 @@ namespace ImageGear.Formats.XMP.BasicJobTicket
 		/// Field names are matched exactly and case-sensitively; unknown names are ignored, and a
 		/// repeated name keeps its last value.
 		/// </summary>
-		internal override void a(NameAndValue[] fields)
+		internal override void SetValues(NameAndValue[] fields)
 		{
 			for (int i = 0; i < fields.Length; ++i) {
 				switch (fields[i].Name) {
@@ -98,7 +98,7 @@ namespace ImageGear.Formats.XMP.BasicJobTicket
 		/// Only set fields are written, in the fixed order name, id, url. With none set this
 		/// returns null rather than an empty array, so an empty job has no fields at all.
 		/// </summary>
-		internal override NameAndValue[] a()
+		internal override NameAndValue[] GetValues()
 		{
 			List<NameAndValue> fields = new List<NameAndValue>();
 			if (this.jobName != null) fields.Add(new NameAndValue("name", this.jobName.Value));
@@ -136,11 +136,11 @@ namespace ImageGear.Formats.XMP.BasicJobTicket
 		/// </summary>
 		internal static ImGearBasicJobTicketXMPMetadata GetFromRoot(ImGearMetadataTree root)
 		{
-			ImGearMetadataTree basicJobTicketTree = root.Children.a(ImGearBasicJobTicketXMPMetadata.basicJobTicketNamespace);
+			ImGearMetadataTree basicJobTicketTree = root.Children.GetTree(ImGearBasicJobTicketXMPMetadata.basicJobTicketNamespace);
 			if (basicJobTicketTree != null) {
-				if ((basicJobTicketTree.a == null) || !(basicJobTicketTree.a is ImGearBasicJobTicketXMPMetadata))
-					basicJobTicketTree.a = new ImGearBasicJobTicketXMPMetadata(basicJobTicketTree);
-				return basicJobTicketTree.a as ImGearBasicJobTicketXMPMetadata;
+				if ((basicJobTicketTree.ExtraData == null) || !(basicJobTicketTree.ExtraData is ImGearBasicJobTicketXMPMetadata))
+					basicJobTicketTree.ExtraData = new ImGearBasicJobTicketXMPMetadata(basicJobTicketTree);
+				return basicJobTicketTree.ExtraData as ImGearBasicJobTicketXMPMetadata;
 			}
 			else
 				return null;
@@ -152,12 +152,12 @@ namespace ImageGear.Formats.XMP.BasicJobTicket
 		/// </summary>
 		internal static void SetInRoot(ImGearMetadataTree root, ImGearBasicJobTicketXMPMetadata sm)
 		{
-			if (sm != null && sm.c().Name != ImGearBasicJobTicketXMPMetadata.basicJobTicketNamespace)
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_METADATA_TREE_TYPE, "Name of the metadata tree does not match the simplified accessor.");
+			if (sm != null && sm.MetadataTree.Name != ImGearBasicJobTicketXMPMetadata.basicJobTicketNamespace)
+				ImGearException.ThrowError(ImGearErrorCodes.WRONG_METADATA_FORMAT, "Name of the metadata tree does not match the simplified accessor.");
 
 			root.Children.Remove(ImGearBasicJobTicketXMPMetadata.basicJobTicketNamespace);
 			if (sm != null)
-				root.Children.Add(sm.c());
+				root.Children.Add(sm.MetadataTree);
 		}
 
 		/// <summary>
@@ -178,7 +178,7 @@ namespace ImageGear.Formats.XMP.BasicJobTicket
 		public ImGearXMPBag<ImGearXMPJob> JobRef { 
 			// JobRef can only be written; each job is stored as a stJob structure in the Job
 			// namespace.
-			set { this.a<ImGearXMPJob>("JobRef", ImGearXMPJob.JobStructure, ImGearXMPJob.JobNamespace, value); }
+			set { this.SaveArraysBy<ImGearXMPJob>("JobRef", ImGearXMPJob.JobStructure, ImGearXMPJob.JobNamespace, value); }
 		}
 	}
 }

@@ -53,7 +53,7 @@ namespace ImageGear.Formats.XMP.DublinCore
 		{
 			// We need to get the child node in the metadata tree that corresponds to this schema,
 			// e.g. the child with the name of the namespace uri.
-			ImageGear.Core.ImGearMetadataTree tree = parent.Children.Get(_Namespace);
+			ImageGear.Core.ImGearMetadataTree tree = parent.Children.GetTree(_Namespace);
 
 			// A null result means the parent has no Dublin Core child yet; no node is created
 			// here, so callers must handle null.
@@ -62,12 +62,12 @@ namespace ImageGear.Formats.XMP.DublinCore
 				// A child may already carry an accessor of another type; only an
 				// ImGearDublinCoreXMPMetadata is reused, any other is replaced so the cast below
 				// cannot yield null.
-				if (tree.Accessor == null || !(tree.Accessor is ImGearDublinCoreXMPMetadata))
+				if (tree.ExtraData == null || !(tree.ExtraData is ImGearDublinCoreXMPMetadata))
 				{
-					tree.Accessor = new ImGearDublinCoreXMPMetadata(tree);
+					tree.ExtraData = new ImGearDublinCoreXMPMetadata(tree);
 
 				}
-				return tree.Accessor as ImGearDublinCoreXMPMetadata;
+				return tree.ExtraData as ImGearDublinCoreXMPMetadata;
 			}
 			return null;
 		}
@@ -82,8 +82,8 @@ namespace ImageGear.Formats.XMP.DublinCore
 		{
 			// An accessor built over a differently named tree would be stored under the wrong name
 			// and never be found again by Create, so it is rejected before anything is removed.
-			if (accessor != null && accessor.Tree.Name != _Namespace)
-				ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.InvalidRange, "Name of the metadata tree does not match the simplified accessor.");
+			if (accessor != null && accessor.MetadataTree.Name != _Namespace)
+				ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.INDEX_OUT_OF_RANGE, "Name of the metadata tree does not match the simplified accessor.");
 
 			// We need to overwrite the child node in the metadata tree that corresponds to this schema,
 			// e.g. the child with the name of the namespace uri.
@@ -92,7 +92,7 @@ namespace ImageGear.Formats.XMP.DublinCore
 			// A null accessor leaves the schema removed, which is how a caller clears all Dublin
 			// Core data from the parent.
 			if (accessor != null)
-				parent.Children.Add(accessor.Tree);
+				parent.Children.Add(accessor.MetadataTree);
 		}
 		/// <summary>
 		/// Instantiate an empty DublinCore metadata accessor.
@@ -110,7 +110,7 @@ namespace ImageGear.Formats.XMP.DublinCore
 		/// </summary>
 		internal ImGearXMPSeq<ImGearXMPDate> Seq_Date(string tagName)
 		{
-			string[] values = GetArrayPropertyValues(this.NamespaceURI, ImGearXMPTagIDs.XMP_SEQ, tagName);
+			string[] values = TagValuesBy(this.NamespaceURI, ImGearXMPTagIDs.Seq, tagName);
 			if (values != null)
 				return new ImGearXMPSeq<ImGearXMPDate>(values);
 			return null;
@@ -122,8 +122,8 @@ namespace ImageGear.Formats.XMP.DublinCore
 		/// </summary>
 		internal void Seq_Date(string tagName, ImGearXMPSeq<ImGearXMPDate> value)
 		{
-			string[] values = value == null ? null : value.ToStringArray();
-			SetArrayPropertyValues(this.NamespaceURI, tagName, ImGearXMPTagIDs.XMP_SEQ, values);
+			string[] values = value == null ? null : value.Serialize();
+			TagValuesBy(this.NamespaceURI, tagName, ImGearXMPTagIDs.Seq, values);
 		}
 		#endregion
 
@@ -131,17 +131,17 @@ namespace ImageGear.Formats.XMP.DublinCore
 		/// <summary>
 		/// Get or set the schema 'contributor'
 		/// </summary>
-		public ImGearXMPBag<ImGearXMPString> Contributor { get { return Bag_String("contributor"); } set { Set("contributor", value); } }
+		public ImGearXMPBag<ImGearXMPString> Contributor { get { return GetStringBag("contributor"); } set { SetValue("contributor", value); } }
 
 		/// <summary>
 		/// Get or set the schema 'coverage'
 		/// </summary>
-		public ImGearXMPString Coverage { get { return SimpleTag_String("coverage"); } set { Set("coverage", value); } }
+		public ImGearXMPString Coverage { get { return GetString("coverage"); } set { SetValue("coverage", value); } }
 
 		/// <summary>
 		/// Get or set the schema 'creator'
 		/// </summary>
-		public ImGearXMPSeq<ImGearXMPString> Creator { get { return Seq_String("creator"); } set { Set("creator", value); } }
+		public ImGearXMPSeq<ImGearXMPString> Creator { get { return GetStringSeq("creator"); } set { SetValue("creator", value); } }
 
 		/// <summary>
 		/// Get or set the schema 'date' The value of this schema attribute is a
@@ -163,36 +163,36 @@ namespace ImageGear.Formats.XMP.DublinCore
 		/// </summary>
 		public ImGearXMPLangAlt Description
 		{
-			// Description, Rights and Title are language alternatives, read through Alt_String
+			// Description, Rights and Title are language alternatives, read through GetLangAlt
 			// rather than the plain string accessors.
-			get { return Alt_String("description"); }
-			set { Set("description", value); }
+			get { return GetLangAlt("description"); }
+			set { SetValue("description", value); }
 		}
 
 		/// <summary>
 		/// Get or set the schema 'format'
 		/// </summary>
-		public ImGearXMPString Format { get { return SimpleTag_String("format"); } set { Set("format", value); } }
+		public ImGearXMPString Format { get { return GetString("format"); } set { SetValue("format", value); } }
 
 		/// <summary>
 		/// Get or set the schema 'identifier'
 		/// </summary>
-		public ImGearXMPString Identifier { get { return SimpleTag_String("identifier"); } set { Set("identifier", value); } }
+		public ImGearXMPString Identifier { get { return GetString("identifier"); } set { SetValue("identifier", value); } }
 
 		/// <summary>
 		/// Get or set the schema 'language'
 		/// </summary>
-		public ImGearXMPBag<ImGearXMPString> Language { get { return Bag_String("language"); } set { Set("language", value); } }
+		public ImGearXMPBag<ImGearXMPString> Language { get { return GetStringBag("language"); } set { SetValue("language", value); } }
 
 		/// <summary>
 		/// Get or set the schema 'publisher'
 		/// </summary>
-		public ImGearXMPBag<ImGearXMPString> Publisher { get { return Bag_String("publisher"); } set { Set("publisher", value); } }
+		public ImGearXMPBag<ImGearXMPString> Publisher { get { return GetStringBag("publisher"); } set { SetValue("publisher", value); } }
 
 		/// <summary>
 		/// Get or set the schema 'relation'
 		/// </summary>
-		public ImGearXMPBag<ImGearXMPString> Relation { get { return Bag_String("relation"); } set { Set("relation", value); } }
+		public ImGearXMPBag<ImGearXMPString> Relation { get { return GetStringBag("relation"); } set { SetValue("relation", value); } }
 
 
 		/// <summary>
@@ -203,20 +203,20 @@ namespace ImageGear.Formats.XMP.DublinCore
 		/// </summary>
 		public ImGearXMPLangAlt Rights
 		{
-			get { return Alt_String("rights"); }
-			set { Set("rights", value); }
+			get { return GetLangAlt("rights"); }
+			set { SetValue("rights", value); }
 		}
 
 		/// <summary>
 		/// Get or set the schema 'source'
 		/// </summary>
-		public ImGearXMPString Source { get { return SimpleTag_String("source"); } set { Set("source", value); } }
+		public ImGearXMPString Source { get { return GetString("source"); } set { SetValue("source", value); } }
 
 
 		/// <summary>
 		/// Get or set the schema 'subject'
 		/// </summary>
-		public ImGearXMPBag<ImGearXMPString> Subject { get { return Bag_String("subject"); } set { Set("subject", value); } }
+		public ImGearXMPBag<ImGearXMPString> Subject { get { return GetStringBag("subject"); } set { SetValue("subject", value); } }
 
 		/// <summary>
 		/// Get or set the schema 'title' There are some differences between XMP metadata lang-alt
@@ -226,14 +226,14 @@ namespace ImageGear.Formats.XMP.DublinCore
 		/// </summary>
 		public ImGearXMPLangAlt Title
 		{
-			get { return Alt_String("title"); }
-			set { Set("title", value); }
+			get { return GetLangAlt("title"); }
+			set { SetValue("title", value); }
 		}
 
 		/// <summary>
 		/// Get or set the schema 'type'
 		/// </summary>
-		public ImGearXMPBag<ImGearXMPString> Type { get { return Bag_String("type"); } set { Set("type", value); } }
+		public ImGearXMPBag<ImGearXMPString> Type { get { return GetStringBag("type"); } set { SetValue("type", value); } }
 
 		#endregion
 	}

@@ -62,13 +62,13 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			ImGearMetadataTree tree;
 			// Only the first child whose name equals the namespace URI is used. Returns null when
 			// the tree has no Dynamic Media node, so callers must check.
-			if ((tree = metadata.Children.FindFirst(s_NS)) != null)
+			if ((tree = metadata.Children.GetTree(s_NS)) != null)
 			{
-				// The accessor is cached on the node's Container. A container of any other type is
+				// The accessor is cached on the node (ExtraData). A cached object of any other type is
 				// replaced, so repeated calls on the same tree return the same instance.
-				if (tree.Container == null || !(tree.Container is ImGearDynamicMediaXMPMetadata))
-					tree.Container = new ImGearDynamicMediaXMPMetadata(tree);
-				return tree.Container as ImGearDynamicMediaXMPMetadata;
+				if (tree.ExtraData == null || !(tree.ExtraData is ImGearDynamicMediaXMPMetadata))
+					tree.ExtraData = new ImGearDynamicMediaXMPMetadata(tree);
+				return tree.ExtraData as ImGearDynamicMediaXMPMetadata;
 			}
 			else
 				return null;
@@ -82,14 +82,14 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		{
 			// The accessor's node must be named with this namespace URI. Otherwise Assign would
 			// attach a node that From could never find again.
-			if (accessor != null && accessor.Node.Name != s_NS)
-				ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidParameter, "Name of the metadata tree does not match the simplified accessor.");
+			if (accessor != null && accessor.MetadataTree.Name != s_NS)
+				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Name of the metadata tree does not match the simplified accessor.");
 			// Any existing Dynamic Media node is removed before the new one is added, so the
 			// parent keeps at most one from this call. A null accessor only removes the existing
 			// node.
 			metadata.Children.Remove(s_NS);
 			if (accessor != null)
-				metadata.Children.Add(accessor.Node);
+				metadata.Children.Add(accessor.MetadataTree);
 		}
 
         /// <summary>
@@ -111,7 +111,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			// "xmpDM".
 			if (nsPrefix == null)
 				nsPrefix = "xmpDM";
-			NameAndValue[] arr = FromStructure(rootName, s, nsPrefix);
+			NameAndValue[] arr = ReadNameAndValuesBy(rootName, s, nsPrefix);
 			// Null from FromStructure, such as when the property is absent, yields null rather
 			// than an empty link.
 			if (arr != null)
@@ -131,7 +131,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			string nsPrefix = GetNamespacePrefix(nsURI);
 			if (nsPrefix == null)
 				nsPrefix = "xmpDM";
-			ToStructure(rootName, s, nsPrefix, "http://ns.adobe.com/xmp/1.0/DynamicMedia/", arr);
+			SaveNameAndValuesBy(rootName, s, nsPrefix, "http://ns.adobe.com/xmp/1.0/DynamicMedia/", arr);
 		}
 
 		// Method which returns an ImGearXMPTime from a metadata tree with a given root name.
@@ -143,7 +143,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			if (nsPrefix == null)
 				nsPrefix = "xmpDM";
 			// Same lookup as GetProjectLink; only the wrapper type differs.
-			NameAndValue[] arr = FromStructure(rootName, s, nsPrefix);
+			NameAndValue[] arr = ReadNameAndValuesBy(rootName, s, nsPrefix);
 			if (arr != null)
 				return new ImGearXMPTime(arr);
 			else
@@ -159,7 +159,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			string nsPrefix = GetNamespacePrefix(nsURI);
 			if (nsPrefix == null)
 				nsPrefix = "xmpDM";
-			ToStructure(rootName, s, nsPrefix, "http://ns.adobe.com/xmp/1.0/DynamicMedia/", arr);
+			SaveNameAndValuesBy(rootName, s, nsPrefix, "http://ns.adobe.com/xmp/1.0/DynamicMedia/", arr);
 		}
 
 		// Method which returns an ImGearXMPTimeScaleStretch from a metadata tree with a given root name.
@@ -171,7 +171,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			if (nsPrefix == null)
 				nsPrefix = "xmpDM";
 			// Same lookup as GetProjectLink; only the wrapper type differs.
-			NameAndValue[] arr = FromStructure(rootName, s, nsPrefix);
+			NameAndValue[] arr = ReadNameAndValuesBy(rootName, s, nsPrefix);
 			if (arr != null)
 				return new ImGearXMPTimeScaleStretch(arr);
 			else
@@ -187,7 +187,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			string nsPrefix = GetNamespacePrefix(nsURI);
 			if (nsPrefix == null)
 				nsPrefix = "xmpDM";
-			ToStructure(rootName, s, nsPrefix, "http://ns.adobe.com/xmp/1.0/DynamicMedia/", arr);
+			SaveNameAndValuesBy(rootName, s, nsPrefix, "http://ns.adobe.com/xmp/1.0/DynamicMedia/", arr);
 		}
 
 		// Method which returns an ImGearXMPBeatSpliceStretch from a metadata tree with a given root name.
@@ -199,7 +199,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			if (nsPrefix == null)
 				nsPrefix = "xmpDM";
 			// Same lookup as GetProjectLink; only the wrapper type differs.
-			NameAndValue[] arr = FromStructure(rootName, s, nsPrefix);
+			NameAndValue[] arr = ReadNameAndValuesBy(rootName, s, nsPrefix);
 			if (arr != null)
 				return new ImGearXMPBeatSpliceStretch(arr);
 			else
@@ -215,7 +215,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			string nsPrefix = GetNamespacePrefix(nsURI);
 			if (nsPrefix == null)
 				nsPrefix = "xmpDM";
-			ToStructure(rootName, s, nsPrefix, "http://ns.adobe.com/xmp/1.0/DynamicMedia/", arr);
+			SaveNameAndValuesBy(rootName, s, nsPrefix, "http://ns.adobe.com/xmp/1.0/DynamicMedia/", arr);
 		}
 
 
@@ -229,7 +229,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 			string nsPrefix = GetNamespacePrefix(nsURI);
 			if (nsPrefix == null)
 				nsPrefix = "xapG";
-			NameAndValue[] arr = FromStructure(rootName, s, nsPrefix);
+			NameAndValue[] arr = ReadNameAndValuesBy(rootName, s, nsPrefix);
 			if (arr != null)
 				return new ImGearXMPColorant(arr);
 			else
@@ -247,7 +247,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 				nsPrefix = "xapG";
 			// The namespace URI given here must match nsURI above, or the fields would be written
 			// under a prefix bound to a different namespace.
-			ToStructure(rootName, s, nsPrefix, "http://ns.adobe.com/xap/1.0/g/", arr);
+			SaveNameAndValuesBy(rootName, s, nsPrefix, "http://ns.adobe.com/xap/1.0/g/", arr);
 		}
 
 		#region Methods
@@ -272,7 +272,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString VideoFrameRate
 		{
 			get { return GetString("videoFrameRate"); }
-			set { SetString("videoFrameRate", value); }
+			set { SetValue("videoFrameRate", value); }
 		}
 
 		/// <summary>
@@ -282,7 +282,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPDimensions VideoFrameSize
 		{
 			get { return GetDimensions("videoFrameSize"); }
-			set { SetDimensions("videoFrameSize", value); }
+			set { SetValue("videoFrameSize", value); }
 		}
 
 
@@ -294,7 +294,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPRational VideoPixelAspectRatio
 		{
 			get { return GetRational("videoPixelAspectRatio"); }
-			set { SetRational("videoPixelAspectRatio", value); }
+			set { SetValue("videoPixelAspectRatio", value); }
 		}
 
 		// 9.3.1.2 Pixel Depth Model
@@ -305,7 +305,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString VideoPixelDepth
 		{
 			get { return GetString("videoPixelDepth"); }
-			set { SetString("videoPixelDepth", value); }
+			set { SetValue("videoPixelDepth", value); }
 		}
 
 
@@ -317,7 +317,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString VideoColorSpace
 		{
 			get { return GetString("videoColorSpace"); }
-			set { SetString("videoColorSpace", value); }
+			set { SetValue("videoColorSpace", value); }
 		}
 
 
@@ -329,7 +329,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString VideoAlphaMode
 		{
 			get { return GetString("videoAlphaMode"); }
-			set { SetString("videoAlphaMode", value); }
+			set { SetValue("videoAlphaMode", value); }
 		}
 
 		/// <summary>
@@ -350,8 +350,8 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		/// <value>The video unity is transparent.</value>
 		public ImGearXMPBoolean VideoAlphaUnityIsTransparent
 		{
-			get { return GetBool("videoAlphaUnityIsTransparent"); }
-			set { SetBool("videoAlphaUnityIsTransparent", value); }
+			get { return GetBoolean("videoAlphaUnityIsTransparent"); }
+			set { SetValue("videoAlphaUnityIsTransparent", value); }
 		}
 
 
@@ -363,7 +363,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString VideoCompressor
 		{
 			get { return GetString("videoCompressor"); }
-			set { SetString("videoCompressor", value); }
+			set { SetValue("videoCompressor", value); }
 		}
 
 
@@ -375,7 +375,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString VideoFieldOrder
 		{
 			get { return GetString("videoFieldOrder"); }
-			set { SetString("videoFieldOrder", value); }
+			set { SetValue("videoFieldOrder", value); }
 		}
 
 
@@ -387,7 +387,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString PullDown
 		{
 			get { return GetString("pullDown"); }
-			set { SetString("pullDown", value); }
+			set { SetValue("pullDown", value); }
 		}
 
 
@@ -398,8 +398,8 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		/// <value>The audio sample rate.</value>
 		public ImGearXMPInteger AudioSampleRate
 		{
-			get { return GetInt("audioSampleRate"); }
-			set { SetInt("audioSampleRate", value); }
+			get { return GetInteger("audioSampleRate"); }
+			set { SetValue("audioSampleRate", value); }
 		}
 
 		/// <summary>
@@ -409,7 +409,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString AudioSampleType
 		{
 			get { return GetString("audioSampleType"); }
-			set { SetString("audioSampleType", value); }
+			set { SetValue("audioSampleType", value); }
 		}
 
 		/// <summary>
@@ -419,7 +419,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString AudioChannelType
 		{
 			get { return GetString("audioChannelType"); }
-			set { SetString("audioChannelType", value); }
+			set { SetValue("audioChannelType", value); }
 		}
 
 		/// <summary>
@@ -429,7 +429,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString AudioCompressor
 		{
 			get { return GetString("audioCompressor"); }
-			set { SetString("audioCompressor", value); }
+			set { SetValue("audioCompressor", value); }
 		}
 
 
@@ -441,7 +441,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString SpeakerPlacement
 		{
 			get { return GetString("speakerPlacement"); }
-			set { SetString("speakerPlacement", value); }
+			set { SetValue("speakerPlacement", value); }
 		}
 
 		/// <summary>
@@ -451,7 +451,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPRational FileDataRate
 		{
 			get { return GetRational("fileDataRate"); }
-			set { SetRational("fileDataRate", value); }
+			set { SetValue("fileDataRate", value); }
 		}
 
 
@@ -463,7 +463,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString TapeName
 		{
 			get { return GetString("tapeName"); }
-			set { SetString("tapeName", value); }
+			set { SetValue("tapeName", value); }
 		}
 
 		/// <summary>
@@ -473,7 +473,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString AltTapeName
 		{
 			get { return GetString("altTapeName"); }
-			set { SetString("altTapeName", value); }
+			set { SetValue("altTapeName", value); }
 		}
 
 		/// <summary>
@@ -495,7 +495,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Scene
 		{
 			get { return GetString("scene"); }
-			set { SetString("scene", value); }
+			set { SetValue("scene", value); }
 		}
 
 		/// <summary>
@@ -505,7 +505,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString ShotName
 		{
 			get { return GetString("shotName"); }
-			set { SetString("shotName", value); }
+			set { SetValue("shotName", value); }
 		}
 
 		/// <summary>
@@ -515,7 +515,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPDate ShotDate
 		{
 			get { return GetDate("shotDate"); }
-			set { SetDate("shotDate", value); }
+			set { SetValue("shotDate", value); }
 		}
 
 		/// <summary>
@@ -525,7 +525,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Shotlocation
 		{
 			get { return GetString("shotlocation"); }
-			set { SetString("shotlocation", value); }
+			set { SetValue("shotlocation", value); }
 		}
 
 		/// <summary>
@@ -535,7 +535,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString LogComment
 		{
 			get { return GetString("logComment"); }
-			set { SetString("logComment", value); }
+			set { SetValue("logComment", value); }
 		}
 
 
@@ -548,7 +548,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		{
 			// Only a setter exists. It passes the xmpDM prefix and namespace explicitly instead of
 			// resolving them from the tree.
-			set { SetSeq<ImGearXMPMarker>("markers", s_DefPrefix, s_NS, value); }
+			set { SaveArraysBy<ImGearXMPMarker>("markers", s_DefPrefix, s_NS, value); }
 		}
 
 
@@ -560,7 +560,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPBag<ImGearXMPMedia> ContributedMedia
 		{
 			// Only a setter exists. Like Markers, it passes the prefix and namespace explicitly.
-			set { SetBag<ImGearXMPMedia>("contributedMedia", s_DefPrefix, s_NS, value); }
+			set { SaveArraysBy<ImGearXMPMedia>("contributedMedia", s_DefPrefix, s_NS, value); }
 
 		}
 
@@ -573,7 +573,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString AbsPeakAudioFilePath
 		{
 			get { return GetString("absPeakAudioFilePath"); }
-			set { SetString("absPeakAudioFilePath", value); }
+			set { SetValue("absPeakAudioFilePath", value); }
 		}
 
 		/// <summary>
@@ -583,7 +583,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString RelativePeakAudioFilePath
 		{
 			get { return GetString("relativePeakAudioFilePath"); }
-			set { SetString("relativePeakAudioFilePath", value); }
+			set { SetValue("relativePeakAudioFilePath", value); }
 		}
 
 
@@ -595,7 +595,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPDate VideoModDate
 		{
 			get { return GetDate("videoModDate"); }
-			set { SetDate("videoModDate", value); }
+			set { SetValue("videoModDate", value); }
 		}
 
 		/// <summary>
@@ -605,7 +605,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPDate AudioModDate
 		{
 			get { return GetDate("audioModDate"); }
-			set { SetDate("audioModDate", value); }
+			set { SetValue("audioModDate", value); }
 		}
 
 		/// <summary>
@@ -615,7 +615,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPDate MetadataModDate
 		{
 			get { return GetDate("metadataModDate"); }
-			set { SetDate("metadataModDate", value); }
+			set { SetValue("metadataModDate", value); }
 		}
 
 
@@ -627,7 +627,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Artist
 		{
 			get { return GetString("artist"); }
-			set { SetString("artist", value); }
+			set { SetValue("artist", value); }
 		}
 
 		/// <summary>
@@ -637,7 +637,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Album
 		{
 			get { return GetString("album"); }
-			set { SetString("album", value); }
+			set { SetValue("album", value); }
 		}
 
 		/// <summary>
@@ -647,8 +647,8 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPInteger TrackNumber
 		{
 			// Reads and writes the property named "Version" in this namespace, not "trackNumber".
-			get { return GetInt("Version"); }
-			set { SetInt("Version", value); }
+			get { return GetInteger("Version"); }
+			set { SetValue("Version", value); }
 		}
 
 		/// <summary>
@@ -658,7 +658,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Genre
 		{
 			get { return GetString("genre"); }
-			set { SetString("genre", value); }
+			set { SetValue("genre", value); }
 		}
 
 		/// <summary>
@@ -668,7 +668,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Copyright
 		{
 			get { return GetString("copyright"); }
-			set { SetString("copyright", value); }
+			set { SetValue("copyright", value); }
 		}
 
 		/// <summary>
@@ -678,7 +678,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPDate ReleaseDate
 		{
 			get { return GetDate("releaseDate"); }
-			set { SetDate("releaseDate", value); }
+			set { SetValue("releaseDate", value); }
 		}
 
 		/// <summary>
@@ -688,7 +688,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Composer
 		{
 			get { return GetString("composer"); }
-			set { SetString("composer", value); }
+			set { SetValue("composer", value); }
 		}
 
 		/// <summary>
@@ -698,7 +698,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Engineer
 		{
 			get { return GetString("engineer"); }
-			set { SetString("engineer", value); }
+			set { SetValue("engineer", value); }
 		}
 
 		/// <summary>
@@ -708,7 +708,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPReal Tempo
 		{
 			get { return GetReal("tempo"); }
-			set { SetReal("tempo", value); }
+			set { SetValue("tempo", value); }
 		}
 
 		/// <summary>
@@ -718,7 +718,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Instrument
 		{
 			get { return GetString("instrument"); }
-			set { SetString("instrument", value); }
+			set { SetValue("instrument", value); }
 		}
 
 		/// <summary>
@@ -757,8 +757,8 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		/// <value>The loop.</value>
 		public ImGearXMPBoolean Loop
 		{
-			get { return GetBool("loop"); }
-			set { SetBool("loop", value); }
+			get { return GetBoolean("loop"); }
+			set { SetValue("loop", value); }
 		}
 
 		/// <summary>
@@ -768,7 +768,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPReal NumberOfBeats
 		{
 			get { return GetReal("numberOfBeats"); }
-			set { SetReal("numberOfBeats", value); }
+			set { SetValue("numberOfBeats", value); }
 		}
 
 		/// <summary>
@@ -778,7 +778,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString Key
 		{
 			get { return GetString("key"); }
-			set { SetString("key", value); }
+			set { SetValue("key", value); }
 		}
 
 		/// <summary>
@@ -788,7 +788,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString StretchMode
 		{
 			get { return GetString("stretchMode"); }
-			set { SetString("stretchMode", value); }
+			set { SetValue("stretchMode", value); }
 		}
 
 		/// <summary>
@@ -810,7 +810,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		public ImGearXMPString ResampleParams
 		{
 			get { return GetString("resampleParams"); }
-			set { SetString("resampleParams", value); }
+			set { SetValue("resampleParams", value); }
 		}
 
 		/// <summary>
@@ -831,7 +831,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         public ImGearXMPString TimeSignature
         {
             get { return GetString("timeSignature"); }
-            set { SetString("timeSignature", value); }
+            set { SetValue("timeSignature", value); }
         }
 
         /// <summary>
@@ -841,7 +841,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         public ImGearXMPString ScaleType
         {
             get { return GetString("scaleType"); }
-            set { SetString("scaleType", value); }
+            set { SetValue("scaleType", value); }
         }
 
 		#endregion

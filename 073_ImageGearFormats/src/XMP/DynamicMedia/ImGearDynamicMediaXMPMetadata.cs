@@ -50,7 +50,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         /// <summary>
         /// Plain-string input is ignored; this structure is filled only from named members.
         /// </summary>
-        internal override void Set(string value)
+        internal override void SetValueFromString(string value)
         {
         }
 
@@ -60,7 +60,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         {
         }
 
-        internal override void Set(NameAndValue[] members)
+        internal override void SetValues(NameAndValue[] members)
         {
             // Member names are matched case-sensitively; unknown names are skipped and a repeated
             // name keeps the last value.
@@ -78,7 +78,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
             }
         }
 
-        internal override NameAndValue[] Get()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> members = new List<NameAndValue>();
             if (_type != null)
@@ -147,7 +147,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
             }
         }
 
-        internal override void Set(string value)
+        internal override void SetValueFromString(string value)
         {
         }
 
@@ -163,7 +163,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         {
         }
 
-        internal override void Set(NameAndValue[] members)
+        internal override void SetValues(NameAndValue[] members)
         {
             for (int i = 0; i < members.Length; i++)
             {
@@ -181,7 +181,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
             }
         }
 
-        internal override NameAndValue[] Get()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> members = new List<NameAndValue>();
             if (_value != null)
@@ -250,7 +250,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
             }
         }
 
-        internal override void Set(string value)
+        internal override void SetValueFromString(string value)
         {
         }
 
@@ -260,7 +260,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         {
         }
 
-        internal override void Set(NameAndValue[] members)
+        internal override void SetValues(NameAndValue[] members)
         {
             for (int i = 0; i < members.Length; i++)
             {
@@ -277,7 +277,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
             }
         }
 
-        internal override NameAndValue[] Get()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> members = new List<NameAndValue>();
             if (_timeValue != null)
@@ -404,7 +404,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
             }
         }
 
-        internal override void Set(string value)
+        internal override void SetValueFromString(string value)
         {
         }
 
@@ -414,7 +414,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         {
         }
 
-        internal override void Set(NameAndValue[] members)
+        internal override void SetValues(NameAndValue[] members)
         {
             for (int i = 0; i < members.Length; i++)
             {
@@ -453,7 +453,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         /// Only non-null members are written, in a fixed order; a marker with nothing set returns
         /// null.
         /// </summary>
-        internal override NameAndValue[] Get()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> members = new List<NameAndValue>();
             if (_startTime != null)
@@ -595,7 +595,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
             }
         }
 
-        internal override void Set(string value)
+        internal override void SetValueFromString(string value)
         {
         }
 
@@ -605,7 +605,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         {
         }
 
-        internal override void Set(NameAndValue[] members)
+        internal override void SetValues(NameAndValue[] members)
         {
             for (int i = 0; i < members.Length; i++)
             {
@@ -626,7 +626,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
                         _duration = ImGearXMPTime.GetXMPTime(members[i].Value);
                         break;
                     case "Managed":
-                        _managed = ImGearXMPBoolean.GetXMPBoolean(members[i].Value);
+                        _managed = ImGearXMPBoolean.FromString(members[i].Value);
                         break;
                     case "WebStatement":
                         _webStatement = ImGearXMPString.GetXMPString(members[i].Value);
@@ -638,7 +638,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         /// <summary>
         /// Writes only the members that are set; null when none are.
         /// </summary>
-        internal override NameAndValue[] Get()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> members = new List<NameAndValue>();
             if (_path != null)
@@ -737,7 +737,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
             }
         }
 
-        internal override void Set(string value)
+        internal override void SetValueFromString(string value)
         {
         }
 
@@ -747,7 +747,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         {
         }
 
-        internal override void Set(NameAndValue[] members)
+        internal override void SetValues(NameAndValue[] members)
         {
             for (int i = 0; i < members.Length; i++)
             {
@@ -759,10 +759,10 @@ namespace ImageGear.Formats.XMP.DynamicMedia
                     case "FrameSize":
                         // Real members go through GetXMPReal, which builds them from the member
                         // text.
-                        _frameSize = ImGearXMPReal.GetXMPReal(members[i].Value);
+                        _frameSize = ImGearXMPReal.Parse(members[i].Value);
                         break;
                     case "FrameOverlappingPercentage":
-                        _frameOverlappingPercentage = ImGearXMPReal.GetXMPReal(members[i].Value);
+                        _frameOverlappingPercentage = ImGearXMPReal.Parse(members[i].Value);
                         break;
                 }
             }
@@ -771,7 +771,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         /// <summary>
         /// Unset members are left out; a structure with none set returns null.
         /// </summary>
-        internal override NameAndValue[] Get()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> members = new List<NameAndValue>();
             if (_quality != null)
@@ -856,7 +856,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
             }
         }
 
-        internal override void Set(string value)
+        internal override void SetValueFromString(string value)
         {
         }
 
@@ -866,17 +866,17 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         {
         }
 
-        internal override void Set(NameAndValue[] members)
+        internal override void SetValues(NameAndValue[] members)
         {
             for (int i = 0; i < members.Length; i++)
             {
                 switch (members[i].Name)
                 {
                     case "UseFileBeatsMarker":
-                        _useFileBeatsMarker = ImGearXMPBoolean.GetXMPBoolean(members[i].Value);
+                        _useFileBeatsMarker = ImGearXMPBoolean.FromString(members[i].Value);
                         break;
                     case "RiseInDecibel":
-                        _riseInDecibel = ImGearXMPReal.GetXMPReal(members[i].Value);
+                        _riseInDecibel = ImGearXMPReal.Parse(members[i].Value);
                         break;
                     case "RiseInTimeDuration":
                         // The rise duration is always null after reading, because GetXMPTime
@@ -890,7 +890,7 @@ namespace ImageGear.Formats.XMP.DynamicMedia
         /// <summary>
         /// Members are written in a fixed order and only when set; null if none are.
         /// </summary>
-        internal override NameAndValue[] Get()
+        internal override NameAndValue[] GetValues()
         {
             List<NameAndValue> members = new List<NameAndValue>();
             if (_useFileBeatsMarker != null)

@@ -59,15 +59,15 @@ namespace ImageGear.Formats.XMP.EXIF
                 // A getter call can change the tree. If the child's Metadata is missing or of
                 // another type, it is replaced by a new EXIF accessor, and the old Metadata object
                 // is dropped.
-                if (exif.Metadata == null || !(exif.Metadata is ImGearEXIFXMPMetadata))
+                if (exif.ExtraData == null || !(exif.ExtraData is ImGearEXIFXMPMetadata))
                 {
                     //
                     // Create EXIF metadata on-the-fly
                     //
-                    exif.Metadata = new ImGearEXIFXMPMetadata(exif);
+                    exif.ExtraData = new ImGearEXIFXMPMetadata(exif);
                 }
                 // The branch above guarantees the type, so this cast never yields null.
-                return exif.Metadata as ImGearEXIFXMPMetadata;
+                return exif.ExtraData as ImGearEXIFXMPMetadata;
             }
             // When there is no EXIF child, the result is null and nothing is added to the root.
             return null;
@@ -82,9 +82,9 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             // Keeps the invariant that FromRootMetadataTree depends on: the child must carry the
             // EXIF URI as its name, or a later lookup will not find it.
-            if (exif != null && exif.GetMetadataTree().Name != EXIFNamespaceURI)
+            if (exif != null && exif.MetadataTree.Name != EXIFNamespaceURI)
             {
-                ImGearException.ThrowError(ImGearErrorCodes.LIBRARY_ERROR, "Name of the metadata tree does not match the simplified accessor.");
+                ImGearException.ThrowError(ImGearErrorCodes.WRONG_METADATA_FORMAT, "Name of the metadata tree does not match the simplified accessor.");
             }
 
             // Removing before adding keeps at most one EXIF child under the root. With a null
@@ -94,7 +94,7 @@ namespace ImageGear.Formats.XMP.EXIF
             if (exif != null)
             {
                 // The tree added here is the one whose name was checked above.
-                root.Children.Add(exif.GetMetadataTree());
+                root.Children.Add(exif.MetadataTree);
             }
         }
 
@@ -115,17 +115,17 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             // The parent name is whatever prefix the document currently maps to the EXIF URI, so
             // lookups follow the document's own prefix.
-            string NativeFlashName = NamespacePrefix(EXIFNamespaceURI);
+            string NativeFlashName = GetNamespacePrefix(EXIFNamespaceURI);
 
             // This is the same text as EXIFNamespaceURI, because the flash fields live in the EXIF
             // namespace itself.
             string FlashNamespaceURI = "http://ns.adobe.com/exif/1.0/";
-            string FlashDefaultNamespacePrefix = this.NamespacePrefix(FlashNamespaceURI);
+            string FlashDefaultNamespacePrefix = this.GetNamespacePrefix(FlashNamespaceURI);
             // For example, if the document maps "ex" to the EXIF URI, the fields are read with
             // "ex". With no mapping, "exif" is used.
             if (FlashDefaultNamespacePrefix == null)
                 FlashDefaultNamespacePrefix = "exif";
-            NameAndValue[] Flash = ValuesArray(NativeFlashName, name, FlashDefaultNamespacePrefix);
+            NameAndValue[] Flash = ReadNameAndValuesBy(NativeFlashName, name, FlashDefaultNamespacePrefix);
             // A null array from ValuesArray becomes a null result, not an empty ImGearXMPFlash.
             if (Flash != null)
                 return new ImGearXMPFlash(Flash);
@@ -142,17 +142,17 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             // GetXMP returns null when no field is set, so an all-empty structure takes the same
             // path as a null value.
-            NameAndValue[] Flash = value == null ? null : value.GetXMP();
-            string ParentName = NamespacePrefix(EXIFNamespaceURI);
+            NameAndValue[] Flash = value == null ? null : value.GetValues();
+            string ParentName = GetNamespacePrefix(EXIFNamespaceURI);
 
             string FlashNamespaceURI = "http://ns.adobe.com/exif/1.0/";
-            string FlashDefaultNamespacePrefix = this.NamespacePrefix(FlashNamespaceURI);
+            string FlashDefaultNamespacePrefix = this.GetNamespacePrefix(FlashNamespaceURI);
             if (FlashDefaultNamespacePrefix == null)
                 FlashDefaultNamespacePrefix = "exif";
 
             // The URI is repeated as a literal. It must equal EXIFNamespaceURI, or writes would go
             // to a different namespace than GetFlash reads.
-            this.Value(ParentName, name, FlashDefaultNamespacePrefix, "http://ns.adobe.com/exif/1.0/", Flash);
+            this.SaveNameAndValuesBy(ParentName, name, FlashDefaultNamespacePrefix, "http://ns.adobe.com/exif/1.0/", Flash);
         }
 
         /// <summary>
@@ -165,13 +165,13 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             // Uses the same prefix rule as GetFlash: the parent is the prefix mapped to the EXIF
             // URI, and the fields use that prefix or "exif".
-            string NativeCFAPatternName = NamespacePrefix(EXIFNamespaceURI);
+            string NativeCFAPatternName = GetNamespacePrefix(EXIFNamespaceURI);
 
             string CFAPatternNamespaceURI = "http://ns.adobe.com/exif/1.0/";
-            string CFAPatternDefaultNamespacePrefix = this.NamespacePrefix(CFAPatternNamespaceURI);
+            string CFAPatternDefaultNamespacePrefix = this.GetNamespacePrefix(CFAPatternNamespaceURI);
             if (CFAPatternDefaultNamespacePrefix == null)
                 CFAPatternDefaultNamespacePrefix = "exif";
-            NameAndValue[] CFAPattern = ValuesArray(NativeCFAPatternName, name, CFAPatternDefaultNamespacePrefix);
+            NameAndValue[] CFAPattern = ReadNameAndValuesBy(NativeCFAPatternName, name, CFAPatternDefaultNamespacePrefix);
             // A missing node gives null, not an empty pattern.
             if (CFAPattern != null)
                 return new ImGearXMPCFAPattern(CFAPattern);
@@ -187,16 +187,16 @@ namespace ImageGear.Formats.XMP.EXIF
         internal void SetCFAPattern(string name, ImGearXMPCFAPattern value)
         {
             // A pattern whose GetXMP yields null is handed on exactly like a null value.
-            NameAndValue[] CFAPattern = value == null ? null : value.GetXMP();
-            string ParentName = NamespacePrefix(EXIFNamespaceURI);
+            NameAndValue[] CFAPattern = value == null ? null : value.GetValues();
+            string ParentName = GetNamespacePrefix(EXIFNamespaceURI);
 
             string CFAPatternNamespaceURI = "http://ns.adobe.com/exif/1.0/";
-            string CFAPatternDefaultNamespacePrefix = this.NamespacePrefix(CFAPatternNamespaceURI);
+            string CFAPatternDefaultNamespacePrefix = this.GetNamespacePrefix(CFAPatternNamespaceURI);
             if (CFAPatternDefaultNamespacePrefix == null)
                 CFAPatternDefaultNamespacePrefix = "exif";
 
             // This literal must stay equal to EXIFNamespaceURI so that reads and writes agree.
-            this.Value(ParentName, name, CFAPatternDefaultNamespacePrefix, "http://ns.adobe.com/exif/1.0/", CFAPattern);
+            this.SaveNameAndValuesBy(ParentName, name, CFAPatternDefaultNamespacePrefix, "http://ns.adobe.com/exif/1.0/", CFAPattern);
         }
 
         /// <summary>
@@ -208,13 +208,13 @@ namespace ImageGear.Formats.XMP.EXIF
         internal ImGearXMPDeviceSettings GetDeviceSettings(string name)
         {
             // Uses the same prefix rule as GetFlash and GetCFAPattern.
-            string NativeDeviceSettingsName = NamespacePrefix(EXIFNamespaceURI);
+            string NativeDeviceSettingsName = GetNamespacePrefix(EXIFNamespaceURI);
 
             string DeviceSettingsNamespaceURI = "http://ns.adobe.com/exif/1.0/";
-            string DeviceSettingsDefaultNamespacePrefix = this.NamespacePrefix(DeviceSettingsNamespaceURI);
+            string DeviceSettingsDefaultNamespacePrefix = this.GetNamespacePrefix(DeviceSettingsNamespaceURI);
             if (DeviceSettingsDefaultNamespacePrefix == null)
                 DeviceSettingsDefaultNamespacePrefix = "exif";
-            NameAndValue[] DeviceSettings = ValuesArray(NativeDeviceSettingsName, name, DeviceSettingsDefaultNamespacePrefix);
+            NameAndValue[] DeviceSettings = ReadNameAndValuesBy(NativeDeviceSettingsName, name, DeviceSettingsDefaultNamespacePrefix);
             // A missing node gives null, not an empty settings object.
             if (DeviceSettings != null)
                 return new ImGearXMPDeviceSettings(DeviceSettings);
@@ -230,16 +230,16 @@ namespace ImageGear.Formats.XMP.EXIF
         internal void SetDeviceSettings(string name, ImGearXMPDeviceSettings value)
         {
             // Settings with no fields set produce null and take the null-value path.
-            NameAndValue[] DeviceSettings = value == null ? null : value.GetXMP();
-            string ParentName = NamespacePrefix(EXIFNamespaceURI);
+            NameAndValue[] DeviceSettings = value == null ? null : value.GetValues();
+            string ParentName = GetNamespacePrefix(EXIFNamespaceURI);
 
             string DeviceSettingsNamespaceURI = "http://ns.adobe.com/exif/1.0/";
-            string DeviceSettingsDefaultNamespacePrefix = this.NamespacePrefix(DeviceSettingsNamespaceURI);
+            string DeviceSettingsDefaultNamespacePrefix = this.GetNamespacePrefix(DeviceSettingsNamespaceURI);
             if (DeviceSettingsDefaultNamespacePrefix == null)
                 DeviceSettingsDefaultNamespacePrefix = "exif";
 
             // This literal must stay equal to EXIFNamespaceURI so that reads and writes agree.
-            this.Value(ParentName, name, DeviceSettingsDefaultNamespacePrefix, "http://ns.adobe.com/exif/1.0/", DeviceSettings);
+            this.SaveNameAndValuesBy(ParentName, name, DeviceSettingsDefaultNamespacePrefix, "http://ns.adobe.com/exif/1.0/", DeviceSettings);
         }
 
         /// <summary>
@@ -252,13 +252,13 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             // Serves both OECF and SpatialFrequencyResponse. Only the name argument selects which
             // one is read.
-            string NativeOECFName = NamespacePrefix(EXIFNamespaceURI);
+            string NativeOECFName = GetNamespacePrefix(EXIFNamespaceURI);
 
             string OECFNamespaceURI = "http://ns.adobe.com/exif/1.0/";
-            string OECFDefaultNamespacePrefix = this.NamespacePrefix(OECFNamespaceURI);
+            string OECFDefaultNamespacePrefix = this.GetNamespacePrefix(OECFNamespaceURI);
             if (OECFDefaultNamespacePrefix == null)
                 OECFDefaultNamespacePrefix = "exif";
-            NameAndValue[] OECF = ValuesArray(NativeOECFName, name, OECFDefaultNamespacePrefix);
+            NameAndValue[] OECF = ReadNameAndValuesBy(NativeOECFName, name, OECFDefaultNamespacePrefix);
             // A missing node gives null, not an empty ImGearXMPOECFSFR.
             if (OECF != null)
                 return new ImGearXMPOECFSFR(OECF);
@@ -274,16 +274,16 @@ namespace ImageGear.Formats.XMP.EXIF
         internal void SetOECFSFR(string name, ImGearXMPOECFSFR value)
         {
             // A structure with no fields set produces null and takes the null-value path.
-            NameAndValue[] OECF = value == null ? null : value.GetXMP();
-            string ParentName = NamespacePrefix(EXIFNamespaceURI);
+            NameAndValue[] OECF = value == null ? null : value.GetValues();
+            string ParentName = GetNamespacePrefix(EXIFNamespaceURI);
 
             string OECFNamespaceURI = "http://ns.adobe.com/exif/1.0/";
-            string OECFDefaultNamespacePrefix = this.NamespacePrefix(OECFNamespaceURI);
+            string OECFDefaultNamespacePrefix = this.GetNamespacePrefix(OECFNamespaceURI);
             if (OECFDefaultNamespacePrefix == null)
                 OECFDefaultNamespacePrefix = "exif";
 
             // This literal must stay equal to EXIFNamespaceURI so that reads and writes agree.
-            this.Value(ParentName, name, OECFDefaultNamespacePrefix, "http://ns.adobe.com/exif/1.0/", OECF);
+            this.SaveNameAndValuesBy(ParentName, name, OECFDefaultNamespacePrefix, "http://ns.adobe.com/exif/1.0/", OECF);
         }
 
         //
@@ -298,11 +298,11 @@ namespace ImageGear.Formats.XMP.EXIF
             {
                 // The text passed here is the XMP property name. Getter and setter must use
                 // identical text, or they address different properties.
-                return StringValue("ExifVersion");
+                return GetString("ExifVersion");
             }
             set
             {
-                Value("ExifVersion", value);
+                SetValue("ExifVersion", value);
             }
         }
         /// <summary>
@@ -312,11 +312,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("FlashpixVersion");
+                return GetString("FlashpixVersion");
             }
             set
             {
-                Value("FlashpixVersion", value);
+                SetValue("FlashpixVersion", value);
             }
         }
         /// <summary>
@@ -327,11 +327,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return EnumValue<ImGearEXIFColorSpace>("ColorSpace");
+                return GetEnum<ImGearEXIFColorSpace>("ColorSpace");
             }
             set
             {
-                Value<ImGearEXIFColorSpace>("ColorSpace", value);
+                SetValue<ImGearEXIFColorSpace>("ColorSpace", value);
             }
         }
         /// <summary>
@@ -342,44 +342,44 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return IntegerSeqValue("ComponentsConfiguration");
+                return GetIntegerSeq("ComponentsConfiguration");
             }
             set
             {
-                Value("ComponentsConfiguration", value);
+                SetValue("ComponentsConfiguration", value);
             }
         }
         public ImGearXMPRational CompressedBitsPerPixel
         {
             get
             {
-                return RationalValue("CompressedBitsPerPixel");
+                return GetRational("CompressedBitsPerPixel");
             }
             set
             {
-                Value("CompressedBitsPerPixel", value);
+                SetValue("CompressedBitsPerPixel", value);
             }
         }
         public ImGearXMPInteger PixelXDimension
         {
             get
             {
-                return IntegerValue("PixelXDimension");
+                return GetInteger("PixelXDimension");
             }
             set
             {
-                Value("PixelXDimension", value);
+                SetValue("PixelXDimension", value);
             }
         }
         public ImGearXMPInteger PixelYDimension
         {
             get
             {
-                return IntegerValue("PixelYDimension");
+                return GetInteger("PixelYDimension");
             }
             set
             {
-                Value("PixelYDimension", value);
+                SetValue("PixelYDimension", value);
             }
         }
         /// <summary>
@@ -389,99 +389,99 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return LangAltValue("UserComment");
+                return GetLangAlt("UserComment");
             }
             set
             {
-                Value("UserComment", value);
+                SetValue("UserComment", value);
             }
         }
         public ImGearXMPString RelatedSoundFile
         {
             get
             {
-                return StringValue("RelatedSoundFile");
+                return GetString("RelatedSoundFile");
             }
             set
             {
-                Value("RelatedSoundFile", value);
+                SetValue("RelatedSoundFile", value);
             }
         }
         public ImGearXMPDate DateTimeOriginal
         {
             get
             {
-                return DateValue("DateTimeOriginal");
+                return GetDate("DateTimeOriginal");
             }
             set
             {
-                Value("DateTimeOriginal", value);
+                SetValue("DateTimeOriginal", value);
             }
         }
         public ImGearXMPDate DateTimeDigitized
         {
             get
             {
-                return DateValue("DateTimeDigitized");
+                return GetDate("DateTimeDigitized");
             }
             set
             {
-                Value("DateTimeDigitized", value);
+                SetValue("DateTimeDigitized", value);
             }
         }
         public ImGearXMPRational ExposureTime
         {
             get
             {
-                return RationalValue("ExposureTime");
+                return GetRational("ExposureTime");
             }
             set
             {
-                Value("ExposureTime", value);
+                SetValue("ExposureTime", value);
             }
         }
         public ImGearXMPRational FNumber
         {
             get
             {
-                return RationalValue("FNumber");
+                return GetRational("FNumber");
             }
             set
             {
-                Value("FNumber", value);
+                SetValue("FNumber", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFExposureProgram> ExposureProgram
         {
             get
             {
-                return EnumValue<ImGearEXIFExposureProgram>("ExposureProgram");
+                return GetEnum<ImGearEXIFExposureProgram>("ExposureProgram");
             }
             set
             {
-                Value<ImGearEXIFExposureProgram>("ExposureProgram", value);
+                SetValue<ImGearEXIFExposureProgram>("ExposureProgram", value);
             }
         }
         public ImGearXMPString SpectralSensitivity
         {
             get
             {
-                return StringValue("SpectralSensitivity");
+                return GetString("SpectralSensitivity");
             }
             set
             {
-                Value("SpectralSensitivity", value);
+                SetValue("SpectralSensitivity", value);
             }
         }
         public ImGearXMPSeq<ImGearXMPInteger> ISOSpeedRatings
         {
             get
             {
-                return IntegerSeqValue("ISOSpeedRatings");
+                return GetIntegerSeq("ISOSpeedRatings");
             }
             set
             {
-                Value("ISOSpeedRatings", value);
+                SetValue("ISOSpeedRatings", value);
             }
         }
         /// <summary>
@@ -503,88 +503,88 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return RationalValue("ShutterSpeedValue");
+                return GetRational("ShutterSpeedValue");
             }
             set
             {
-                Value("ShutterSpeedValue", value);
+                SetValue("ShutterSpeedValue", value);
             }
         }
         public ImGearXMPRational ApertureValue
         {
             get
             {
-                return RationalValue("ApertureValue");
+                return GetRational("ApertureValue");
             }
             set
             {
-                Value("ApertureValue", value);
+                SetValue("ApertureValue", value);
             }
         }
         public ImGearXMPRational BrightnessValue
         {
             get
             {
-                return RationalValue("BrightnessValue");
+                return GetRational("BrightnessValue");
             }
             set
             {
-                Value("BrightnessValue", value);
+                SetValue("BrightnessValue", value);
             }
         }
         public ImGearXMPRational ExposureBiasValue
         {
             get
             {
-                return RationalValue("ExposureBiasValue");
+                return GetRational("ExposureBiasValue");
             }
             set
             {
-                Value("ExposureBiasValue", value);
+                SetValue("ExposureBiasValue", value);
             }
         }
         public ImGearXMPRational MaxApertureValue
         {
             get
             {
-                return RationalValue("MaxApertureValue");
+                return GetRational("MaxApertureValue");
             }
             set
             {
-                Value("MaxApertureValue", value);
+                SetValue("MaxApertureValue", value);
             }
         }
         public ImGearXMPRational SubjectDistance
         {
             get
             {
-                return RationalValue("SubjectDistance");
+                return GetRational("SubjectDistance");
             }
             set
             {
-                Value("SubjectDistance", value);
+                SetValue("SubjectDistance", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFMeteringMode> MeteringMode
         {
             get
             {
-                return EnumValue<ImGearEXIFMeteringMode>("MeteringMode");
+                return GetEnum<ImGearEXIFMeteringMode>("MeteringMode");
             }
             set
             {
-                Value<ImGearEXIFMeteringMode>("MeteringMode", value);
+                SetValue<ImGearEXIFMeteringMode>("MeteringMode", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFLightSource> LightSource
         {
             get
             {
-                return EnumValue<ImGearEXIFLightSource>("LightSource");
+                return GetEnum<ImGearEXIFLightSource>("LightSource");
             }
             set
             {
-                Value<ImGearEXIFLightSource>("LightSource", value);
+                SetValue<ImGearEXIFLightSource>("LightSource", value);
             }
         }
         /// <summary>
@@ -606,33 +606,33 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return RationalValue("FocalLength");
+                return GetRational("FocalLength");
             }
             set
             {
-                Value("FocalLength", value);
+                SetValue("FocalLength", value);
             }
         }
         public ImGearXMPSeq<ImGearXMPInteger> SubjectArea
         {
             get
             {
-                return IntegerSeqValue("SubjectArea");
+                return GetIntegerSeq("SubjectArea");
             }
             set
             {
-                Value("SubjectArea", value);
+                SetValue("SubjectArea", value);
             }
         }
         public ImGearXMPRational FlashEnergy
         {
             get
             {
-                return RationalValue("FlashEnergy");
+                return GetRational("FlashEnergy");
             }
             set
             {
-                Value("FlashEnergy", value);
+                SetValue("FlashEnergy", value);
             }
         }
         public ImGearXMPOECFSFR SpatialFrequencyResponse
@@ -650,22 +650,22 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return RationalValue("FocalPlaneXResolution");
+                return GetRational("FocalPlaneXResolution");
             }
             set
             {
-                Value("FocalPlaneXResolution", value);
+                SetValue("FocalPlaneXResolution", value);
             }
         }
         public ImGearXMPRational FocalPlaneYResolution
         {
             get
             {
-                return RationalValue("FocalPlaneYResolution");
+                return GetRational("FocalPlaneYResolution");
             }
             set
             {
-                Value("FocalPlaneYResolution", value);
+                SetValue("FocalPlaneYResolution", value);
             }
         }
         /// <summary>
@@ -675,66 +675,66 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return EnumValue<ImGearTIFFResolutionUnit>("FocalPlaneResolutionUnit");
+                return GetEnum<ImGearTIFFResolutionUnit>("FocalPlaneResolutionUnit");
             }
             set
             {
-                Value<ImGearTIFFResolutionUnit>("FocalPlaneResolutionUnit", value);
+                SetValue<ImGearTIFFResolutionUnit>("FocalPlaneResolutionUnit", value);
             }
         }
         public ImGearXMPSeq<ImGearXMPInteger> SubjectLocation
         {
             get
             {
-                return IntegerSeqValue("SubjectLocation");
+                return GetIntegerSeq("SubjectLocation");
             }
             set
             {
-                Value("SubjectLocation", value);
+                SetValue("SubjectLocation", value);
             }
         }
         public ImGearXMPRational ExposureIndex
         {
             get
             {
-                return RationalValue("ExposureIndex");
+                return GetRational("ExposureIndex");
             }
             set
             {
-                Value("ExposureIndex", value);
+                SetValue("ExposureIndex", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFSensingMethod> SensingMethod
         {
             get
             {
-                return EnumValue<ImGearEXIFSensingMethod>("SensingMethod");
+                return GetEnum<ImGearEXIFSensingMethod>("SensingMethod");
             }
             set
             {
-                Value<ImGearEXIFSensingMethod>("SensingMethod", value);
+                SetValue<ImGearEXIFSensingMethod>("SensingMethod", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFFileSource> FileSource
         {
             get
             {
-                return EnumValue<ImGearEXIFFileSource>("FileSource");
+                return GetEnum<ImGearEXIFFileSource>("FileSource");
             }
             set
             {
-                Value<ImGearEXIFFileSource>("FileSource", value);
+                SetValue<ImGearEXIFFileSource>("FileSource", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFSceneType> SceneType
         {
             get
             {
-                return EnumValue<ImGearEXIFSceneType>("SceneType");
+                return GetEnum<ImGearEXIFSceneType>("SceneType");
             }
             set
             {
-                Value<ImGearEXIFSceneType>("SceneType", value);
+                SetValue<ImGearEXIFSceneType>("SceneType", value);
             }
         }
         /// <summary>
@@ -755,110 +755,110 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return EnumValue<ImGearEXIFCustomRendered>("CustomRendered");
+                return GetEnum<ImGearEXIFCustomRendered>("CustomRendered");
             }
             set
             {
-                Value<ImGearEXIFCustomRendered>("CustomRendered", value);
+                SetValue<ImGearEXIFCustomRendered>("CustomRendered", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFExposureMode> ExposureMode
         {
             get
             {
-                return EnumValue<ImGearEXIFExposureMode>("ExposureMode");
+                return GetEnum<ImGearEXIFExposureMode>("ExposureMode");
             }
             set
             {
-                Value<ImGearEXIFExposureMode>("ExposureMode", value);
+                SetValue<ImGearEXIFExposureMode>("ExposureMode", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFWhiteBalanceMode> WhiteBalance
         {
             get
             {
-                return EnumValue<ImGearEXIFWhiteBalanceMode>("WhiteBalance");
+                return GetEnum<ImGearEXIFWhiteBalanceMode>("WhiteBalance");
             }
             set
             {
-                Value<ImGearEXIFWhiteBalanceMode>("WhiteBalance", value);
+                SetValue<ImGearEXIFWhiteBalanceMode>("WhiteBalance", value);
             }
         }
         public ImGearXMPRational DigitalZoomRatio
         {
             get
             {
-                return RationalValue("DigitalZoomRatio");
+                return GetRational("DigitalZoomRatio");
             }
             set
             {
-                Value("DigitalZoomRatio", value);
+                SetValue("DigitalZoomRatio", value);
             }
         }
         public ImGearXMPInteger FocalLengthIn35mmFilm
         {
             get
             {
-                return IntegerValue("FocalLengthIn35mmFilm");
+                return GetInteger("FocalLengthIn35mmFilm");
             }
             set
             {
-                Value("FocalLengthIn35mmFilm", value);
+                SetValue("FocalLengthIn35mmFilm", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFSceneCaptureType> SceneCaptureType
         {
             get
             {
-                return EnumValue<ImGearEXIFSceneCaptureType>("SceneCaptureType");
+                return GetEnum<ImGearEXIFSceneCaptureType>("SceneCaptureType");
             }
             set
             {
-                Value<ImGearEXIFSceneCaptureType>("SceneCaptureType", value);
+                SetValue<ImGearEXIFSceneCaptureType>("SceneCaptureType", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFGainControl> GainControl
         {
             get
             {
-                return EnumValue<ImGearEXIFGainControl>("GainControl");
+                return GetEnum<ImGearEXIFGainControl>("GainControl");
             }
             set
             {
-                Value<ImGearEXIFGainControl>("GainControl", value);
+                SetValue<ImGearEXIFGainControl>("GainControl", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFContrastMode> Contrast
         {
             get
             {
-                return EnumValue<ImGearEXIFContrastMode>("Contrast");
+                return GetEnum<ImGearEXIFContrastMode>("Contrast");
             }
             set
             {
-                Value<ImGearEXIFContrastMode>("Contrast", value);
+                SetValue<ImGearEXIFContrastMode>("Contrast", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFSaturationMode> Saturation
         {
             get
             {
-                return EnumValue<ImGearEXIFSaturationMode>("Saturation");
+                return GetEnum<ImGearEXIFSaturationMode>("Saturation");
             }
             set
             {
-                Value<ImGearEXIFSaturationMode>("Saturation", value);
+                SetValue<ImGearEXIFSaturationMode>("Saturation", value);
             }
         }
         public ImGearXMPEnum<ImGearEXIFSharpnessMode> Sharpness
         {
             get
             {
-                return EnumValue<ImGearEXIFSharpnessMode>("Sharpness");
+                return GetEnum<ImGearEXIFSharpnessMode>("Sharpness");
             }
             set
             {
-                Value<ImGearEXIFSharpnessMode>("Sharpness", value);
+                SetValue<ImGearEXIFSharpnessMode>("Sharpness", value);
             }
         }
         /// <summary>
@@ -880,22 +880,22 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return EnumValue<ImGearEXIFSubjectDistanceRange>("SubjectDistanceRange");
+                return GetEnum<ImGearEXIFSubjectDistanceRange>("SubjectDistanceRange");
             }
             set
             {
-                Value<ImGearEXIFSubjectDistanceRange>("SubjectDistanceRange", value);
+                SetValue<ImGearEXIFSubjectDistanceRange>("SubjectDistanceRange", value);
             }
         }
         public ImGearXMPString ImageUniqueID
         {
             get
             {
-                return StringValue("ImageUniqueID");
+                return GetString("ImageUniqueID");
             }
             set
             {
-                Value("ImageUniqueID", value);
+                SetValue("ImageUniqueID", value);
             }
         }
         /// <summary>
@@ -905,11 +905,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSVersionID");
+                return GetString("GPSVersionID");
             }
             set
             {
-                Value("GPSVersionID", value);
+                SetValue("GPSVersionID", value);
             }
         }
         /// <summary>
@@ -923,11 +923,11 @@ namespace ImageGear.Formats.XMP.EXIF
             // are not split into separate fields.
             get
             {
-                return StringValue("GPSLatitude");
+                return GetString("GPSLatitude");
             }
             set
             {
-                Value("GPSLatitude", value);
+                SetValue("GPSLatitude", value);
             }
         }
         /// <summary>
@@ -939,11 +939,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSLongitude");
+                return GetString("GPSLongitude");
             }
             set
             {
-                Value("GPSLongitude", value);
+                SetValue("GPSLongitude", value);
             }
         }
         /// <summary>
@@ -953,11 +953,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return EnumValue<ImGearEXIFGPSAltitudeReference>("GPSAltitudeRef");
+                return GetEnum<ImGearEXIFGPSAltitudeReference>("GPSAltitudeRef");
             }
             set
             {
-                Value<ImGearEXIFGPSAltitudeReference>("GPSAltitudeRef", value);
+                SetValue<ImGearEXIFGPSAltitudeReference>("GPSAltitudeRef", value);
             }
         }
         /// <summary>
@@ -969,11 +969,11 @@ namespace ImageGear.Formats.XMP.EXIF
             // GPSAltitudeRef.
             get
             {
-                return RationalValue("GPSAltitude");
+                return GetRational("GPSAltitude");
             }
             set
             {
-                Value("GPSAltitude", value);
+                SetValue("GPSAltitude", value);
             }
         }
         /// <summary>
@@ -983,11 +983,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return DateValue("GPSTimeStamp");
+                return GetDate("GPSTimeStamp");
             }
             set
             {
-                Value("GPSTimeStamp", value);
+                SetValue("GPSTimeStamp", value);
             }
         }
         /// <summary>
@@ -997,11 +997,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSSatellites");
+                return GetString("GPSSatellites");
             }
             set
             {
-                Value("GPSSatellites", value);
+                SetValue("GPSSatellites", value);
             }
         }
         /// <summary>
@@ -1011,11 +1011,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSStatus");
+                return GetString("GPSStatus");
             }
             set
             {
-                Value("GPSStatus", value);
+                SetValue("GPSStatus", value);
             }
         }
         /// <summary>
@@ -1025,11 +1025,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSMeasureMode");
+                return GetString("GPSMeasureMode");
             }
             set
             {
-                Value("GPSMeasureMode", value);
+                SetValue("GPSMeasureMode", value);
             }
         }
         /// <summary>
@@ -1039,11 +1039,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return RationalValue("GPSDOP");
+                return GetRational("GPSDOP");
             }
             set
             {
-                Value("GPSDOP", value);
+                SetValue("GPSDOP", value);
             }
         }
         /// <summary>
@@ -1053,11 +1053,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSSpeedRef");
+                return GetString("GPSSpeedRef");
             }
             set
             {
-                Value("GPSSpeedRef", value);
+                SetValue("GPSSpeedRef", value);
             }
         }
         /// <summary>
@@ -1067,11 +1067,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return RationalValue("GPSSpeed");
+                return GetRational("GPSSpeed");
             }
             set
             {
-                Value("GPSSpeed", value);
+                SetValue("GPSSpeed", value);
             }
         }
         /// <summary>
@@ -1081,11 +1081,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSTrackRef");
+                return GetString("GPSTrackRef");
             }
             set
             {
-                Value("GPSTrackRef", value);
+                SetValue("GPSTrackRef", value);
             }
         }
         /// <summary>
@@ -1095,11 +1095,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return RationalValue("GPSTrack");
+                return GetRational("GPSTrack");
             }
             set
             {
-                Value("GPSTrack", value);
+                SetValue("GPSTrack", value);
             }
         }
         /// <summary>
@@ -1111,11 +1111,11 @@ namespace ImageGear.Formats.XMP.EXIF
             // and GPSDestDistanceRef are plain strings.
             get
             {
-                return EnumValue<ImGearEXIFGPSDirectionReference>("GPSImgDirectionRef");
+                return GetEnum<ImGearEXIFGPSDirectionReference>("GPSImgDirectionRef");
             }
             set
             {
-                Value<ImGearEXIFGPSDirectionReference>("GPSImgDirectionRef", value);
+                SetValue<ImGearEXIFGPSDirectionReference>("GPSImgDirectionRef", value);
             }
         }
         /// <summary>
@@ -1125,11 +1125,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return RationalValue("GPSImgDirection");
+                return GetRational("GPSImgDirection");
             }
             set
             {
-                Value("GPSImgDirection", value);
+                SetValue("GPSImgDirection", value);
             }
         }
         /// <summary>
@@ -1139,11 +1139,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSMapDatum");
+                return GetString("GPSMapDatum");
             }
             set
             {
-                Value("GPSMapDatum", value);
+                SetValue("GPSMapDatum", value);
             }
         }
         /// <summary>
@@ -1153,11 +1153,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSDestLatitude");
+                return GetString("GPSDestLatitude");
             }
             set
             {
-                Value("GPSDestLatitude", value);
+                SetValue("GPSDestLatitude", value);
             }
         }
         /// <summary>
@@ -1167,11 +1167,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSDestLongitude");
+                return GetString("GPSDestLongitude");
             }
             set
             {
-                Value("GPSDestLongitude", value);
+                SetValue("GPSDestLongitude", value);
             }
         }
         /// <summary>
@@ -1181,11 +1181,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSDestBearingRef");
+                return GetString("GPSDestBearingRef");
             }
             set
             {
-                Value("GPSDestBearingRef", value);
+                SetValue("GPSDestBearingRef", value);
             }
         }
         /// <summary>
@@ -1195,11 +1195,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return RationalValue("GPSDestBearing");
+                return GetRational("GPSDestBearing");
             }
             set
             {
-                Value("GPSDestBearing", value);
+                SetValue("GPSDestBearing", value);
             }
         }
         /// <summary>
@@ -1209,11 +1209,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSDestDistanceRef");
+                return GetString("GPSDestDistanceRef");
             }
             set
             {
-                Value("GPSDestDistanceRef", value);
+                SetValue("GPSDestDistanceRef", value);
             }
         }
         /// <summary>
@@ -1223,11 +1223,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return RationalValue("GPSDestDistance");
+                return GetRational("GPSDestDistance");
             }
             set
             {
-                Value("GPSDestDistance", value);
+                SetValue("GPSDestDistance", value);
             }
         }
         /// <summary>
@@ -1237,11 +1237,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSProcessingMethod");
+                return GetString("GPSProcessingMethod");
             }
             set
             {
-                Value("GPSProcessingMethod", value);
+                SetValue("GPSProcessingMethod", value);
             }
         }
         /// <summary>
@@ -1251,11 +1251,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return StringValue("GPSAreaInformation");
+                return GetString("GPSAreaInformation");
             }
             set
             {
-                Value("GPSAreaInformation", value);
+                SetValue("GPSAreaInformation", value);
             }
         }
         /// <summary>
@@ -1265,11 +1265,11 @@ namespace ImageGear.Formats.XMP.EXIF
         {
             get
             {
-                return EnumValue<ImGearEXIFGPSDifferential>("GPSDifferential");
+                return GetEnum<ImGearEXIFGPSDifferential>("GPSDifferential");
             }
             set
             {
-                Value<ImGearEXIFGPSDifferential>("GPSDifferential", value);
+                SetValue<ImGearEXIFGPSDifferential>("GPSDifferential", value);
             }
         }
 

@@ -27,11 +27,11 @@ namespace ImageGear.Formats.XMP.EXIFAux
 		/// </summary>
 		internal static ImGearEXIFAuxXMPMetadata GetFromRoot(ImGearMetadataTree root)
 		{
-			ImGearMetadataTree exifAuxTree = root.Children.a(ImGearEXIFAuxXMPMetadata.exifAuxNamespace);
+			ImGearMetadataTree exifAuxTree = root.Children.GetTree(ImGearEXIFAuxXMPMetadata.exifAuxNamespace);
 			if (exifAuxTree != null) {
-				if ((exifAuxTree.a == null) || !(exifAuxTree.a is ImGearEXIFAuxXMPMetadata))
-					exifAuxTree.a = new ImGearEXIFAuxXMPMetadata(exifAuxTree);
-				return exifAuxTree.a as ImGearEXIFAuxXMPMetadata;
+				if ((exifAuxTree.ExtraData == null) || !(exifAuxTree.ExtraData is ImGearEXIFAuxXMPMetadata))
+					exifAuxTree.ExtraData = new ImGearEXIFAuxXMPMetadata(exifAuxTree);
+				return exifAuxTree.ExtraData as ImGearEXIFAuxXMPMetadata;
 			}
 			else
 				return null;
@@ -43,14 +43,14 @@ namespace ImageGear.Formats.XMP.EXIFAux
 		/// </summary>
 		internal static void SetInRoot(ImGearMetadataTree root, ImGearEXIFAuxXMPMetadata sm)
 		{
-			if (sm != null && sm.c().Name != ImGearEXIFAuxXMPMetadata.exifAuxNamespace)
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_METADATA_TREE_TYPE, "Name of the metadata tree does not match the simplified accessor.");
+			if (sm != null && sm.MetadataTree.Name != ImGearEXIFAuxXMPMetadata.exifAuxNamespace)
+				ImGearException.ThrowError(ImGearErrorCodes.WRONG_METADATA_FORMAT, "Name of the metadata tree does not match the simplified accessor.");
 
 			// Any existing aux child is removed first, so there is never more than one; passing
 			// null just clears it.
 			root.Children.Remove(ImGearEXIFAuxXMPMetadata.exifAuxNamespace);
 			if (sm != null)
-				root.Children.Add(sm.c());
+				root.Children.Add(sm.MetadataTree);
 		}
 
 		/// <summary>
@@ -66,13 +66,13 @@ namespace ImageGear.Formats.XMP.EXIFAux
 		public ImGearXMPString Lens { 
 			// Values are stored under the bare property names, with the namespace supplied by
 			// NamespaceURI.
-			get { return ew("Lens"); } 
-			set { base.a("Lens", value); }
+			get { return GetString("Lens"); } 
+			set { base.SetValue("Lens", value); }
 		}
 
 		public ImGearXMPString SerialNumber { 
-			get { return ew("SerialNumber"); } 
-			set { base.a("SerialNumber", value); }
+			get { return GetString("SerialNumber"); } 
+			set { base.SetValue("SerialNumber", value); }
 		}
 	}
 }

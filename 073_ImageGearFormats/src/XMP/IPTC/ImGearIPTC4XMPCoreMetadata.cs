@@ -68,13 +68,13 @@ namespace ImageGear.Formats.XMP.IPTC
             ImGearMetadataTree tree;
            // Only the first child named with the IPTC Core URI is used. Returns null when none
            // exists.
-           if ((tree = metadata.Children.FindFirst(s_NS)) != null)
+           if ((tree = metadata.Children.GetTree(s_NS)) != null)
             {
                // Caches the accessor on the node. A container of another type is replaced, so
                // later calls return the same instance.
-               if (tree.Container == null || !(tree.Container is ImGearIPTC4XMPCoreMetadata))
-                   tree.Container = new ImGearIPTC4XMPCoreMetadata(tree);
-               return tree.Container as ImGearIPTC4XMPCoreMetadata;
+               if (tree.ExtraData == null || !(tree.ExtraData is ImGearIPTC4XMPCoreMetadata))
+                   tree.ExtraData = new ImGearIPTC4XMPCoreMetadata(tree);
+               return tree.ExtraData as ImGearIPTC4XMPCoreMetadata;
             }
             else
                 return null;
@@ -88,13 +88,13 @@ namespace ImageGear.Formats.XMP.IPTC
         {
            // The accessor's node must carry the IPTC Core URI as its name, or From could not find
            // it after assignment.
-           if (accessor != null && accessor.Node.Name != s_NS)
-               ImGearException.ThrowError(ImGearErrorCodes.ErrInvalidParameter, "Name of the metadata tree does not match the simplified accessor.");
+           if (accessor != null && accessor.MetadataTree.Name != s_NS)
+               ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Name of the metadata tree does not match the simplified accessor.");
            // The old node is removed first, so the parent keeps at most one from this call. A null
            // accessor only removes it.
            metadata.Children.Remove(s_NS);
             if (accessor != null)
-                metadata.Children.Add(accessor.Node);
+                metadata.Children.Add(accessor.MetadataTree);
 
         }
 
@@ -115,7 +115,7 @@ namespace ImageGear.Formats.XMP.IPTC
             // "Iptc4xmpCore".
             if (nsPrefix == null)
                 nsPrefix = "Iptc4xmpCore";
-            NameAndValue[] arr = FromStructure(rootName, s, nsPrefix);
+            NameAndValue[] arr = ReadNameAndValuesBy(rootName, s, nsPrefix);
             // Null when the structure is absent or empty, never an ImGearXMPContactInfo with all
             // fields null.
             if (arr != null)
@@ -135,7 +135,7 @@ namespace ImageGear.Formats.XMP.IPTC
             string nsPrefix = GetNamespacePrefix(nsURI);
             if (nsPrefix == null)
                 nsPrefix = "Iptc4xmpCore";
-            ToStructure(rootName, s, nsPrefix, "http://iptc.org/std/Iptc4xmpCore/1.0/xmlns/", arr);
+            SaveNameAndValuesBy(rootName, s, nsPrefix, "http://iptc.org/std/Iptc4xmpCore/1.0/xmlns/", arr);
         }
 
 		#region Methods
@@ -147,7 +147,7 @@ namespace ImageGear.Formats.XMP.IPTC
         public ImGearXMPString City
         {
             get { return GetString("City"); }
-            set { SetString("City", value); }
+            set { SetValue("City", value); }
         }
 
 		/// <summary>
@@ -159,7 +159,7 @@ namespace ImageGear.Formats.XMP.IPTC
             // A language alternative, so one value may exist per language. Description,
             // RightsUsageTerms and Title are handled the same way.
             get { return GetLangAlt("CopyrightNotice"); }
-            set { SetLangAlt("CopyrightNotice", value); }
+            set { SetValue("CopyrightNotice", value); }
 		}
 
 		/// <summary>
@@ -169,7 +169,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPString Country
 		{
 			get { return GetString("Country"); }
-			set { SetString("Country", value); }
+			set { SetValue("Country", value); }
 		}
 
 		/// <summary>
@@ -179,7 +179,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPString CountryCode
 		{
 			get { return GetString("CountryCode"); }
-			set { SetString("CountryCode", value); }
+			set { SetValue("CountryCode", value); }
 		}
 
 		/// <summary>
@@ -189,8 +189,8 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPSeq<ImGearXMPString> Creator
 		{
 			// An ordered sequence, so the order of creators is kept on write and read.
-			get { return GetSeq<ImGearXMPString>("Creator"); }
-			set { SetSeq<ImGearXMPString>("Creator", value); }
+			get { return GetStringSeq("Creator"); }
+			set { SetValue("Creator", value); }
 		}
 
 		/// <summary>
@@ -211,7 +211,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPString JobTitle
 		{
 			get { return GetString("JobTitle"); }
-			set { SetString("JobTitle", value); }
+			set { SetValue("JobTitle", value); }
 		}
 
 		/// <summary>
@@ -221,7 +221,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPDate DateCreated
 		{
 			get { return GetDate("DateCreated"); }
-			set { SetDate("DateCreated", value); }
+			set { SetValue("DateCreated", value); }
 		}
 
 		/// <summary>
@@ -231,7 +231,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPLangAlt Description
 		{
 			get { return GetLangAlt("Description"); }
-			set { SetLangAlt("Description", value); }
+			set { SetValue("Description", value); }
 		}
 
 		/// <summary>
@@ -241,7 +241,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPString DescriptionWriter
 		{
 			get { return GetString("DescriptionWriter"); }
-			set { SetString("DescriptionWriter", value); }
+			set { SetValue("DescriptionWriter", value); }
 		}
 
 		/// <summary>
@@ -251,7 +251,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPString HeadLine
 		{
 			get { return GetString("HeadLine"); }
-			set { SetString("HeadLine", value); }
+			set { SetValue("HeadLine", value); }
 		}
 
 		/// <summary>
@@ -261,7 +261,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPString Instructions
 		{
 			get { return GetString("Instructions"); }
-			set { SetString("Instructions", value); }
+			set { SetValue("Instructions", value); }
 		}
 
 		/// <summary>
@@ -274,7 +274,7 @@ namespace ImageGear.Formats.XMP.IPTC
 			// Same property name as IntellectualGenre, so the two properties always read and write
 			// the same value.
 			get { return GetString("IntellectualGenre"); }
-			set { SetString("IntellectualGenre", value); }
+			set { SetValue("IntellectualGenre", value); }
 		}
 
         /// <summary>
@@ -284,7 +284,7 @@ namespace ImageGear.Formats.XMP.IPTC
         public ImGearXMPString IntellectualGenre
         {
             get { return GetString("IntellectualGenre"); }
-            set { SetString("IntellectualGenre", value); }
+            set { SetValue("IntellectualGenre", value); }
         }
 
 		/// <summary>
@@ -294,7 +294,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPString JobID
 		{
 			get { return GetString("JobID"); }
-			set { SetString("JobID", value); }
+			set { SetValue("JobID", value); }
 		}
 
 		/// <summary>
@@ -304,8 +304,8 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPBag<ImGearXMPString> Keywords
 		{
 			// An unordered bag. Scene2 and SubjectCode are handled the same way.
-			get { return GetBag<ImGearXMPString>("Keywords"); }
-			set { SetBag<ImGearXMPString>("Keywords", value); }
+			get { return GetStringBag("Keywords"); }
+			set { SetValue("Keywords", value); }
 		}
 
 		/// <summary>
@@ -315,7 +315,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPString Location
 		{
 			get { return GetString("Location"); }
-			set { SetString("Location", value); }
+			set { SetValue("Location", value); }
 		}
 
 		/// <summary>
@@ -325,7 +325,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPString Provider
 		{
 			get { return GetString("Provider"); }
-			set { SetString("Provider", value); }
+			set { SetValue("Provider", value); }
 		}
 
 		/// <summary>
@@ -336,7 +336,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		{
 			// The property name contains a hyphen, unlike the C# name.
 			get { return GetString("Province-State"); }
-			set { SetString("Province-State", value); }
+			set { SetValue("Province-State", value); }
 		}
 
 		/// <summary>
@@ -346,7 +346,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPLangAlt RightsUsageTerms
 		{
 			get { return GetLangAlt("RightsUsageTerms"); }
-			set { SetLangAlt("RightsUsageTerms", value); }
+			set { SetValue("RightsUsageTerms", value); }
 		}
 
 		/// <summary>
@@ -359,7 +359,7 @@ namespace ImageGear.Formats.XMP.IPTC
 			// Same property name as Scene2, but read and written as a single string rather than a
 			// bag.
 			get { return GetString("Scene"); }
-			set { SetString("Scene", value); }
+			set { SetValue("Scene", value); }
 		}
 
         /// <summary>
@@ -370,8 +370,8 @@ namespace ImageGear.Formats.XMP.IPTC
         {
             // Shares the "Scene" property with the obsolete Scene. Writing either one affects what
             // the other reads.
-            get { return GetBag<ImGearXMPString>("Scene"); }
-            set { SetBag<ImGearXMPString>("Scene", value); }
+            get { return GetStringBag("Scene"); }
+            set { SetValue("Scene", value); }
         }
 
         /// <summary>
@@ -381,7 +381,7 @@ namespace ImageGear.Formats.XMP.IPTC
         public ImGearXMPString Source
         {
             get { return GetString("Source"); }
-            set { SetString("Source", value); }
+            set { SetValue("Source", value); }
         }
 
         /// <summary>
@@ -390,8 +390,8 @@ namespace ImageGear.Formats.XMP.IPTC
         /// <value>The subject code.</value>
         public ImGearXMPBag<ImGearXMPString> SubjectCode
         {
-            get { return GetBag<ImGearXMPString>("SubjectCode"); }
-            set { SetBag<ImGearXMPString>("SubjectCode", value); }
+            get { return GetStringBag("SubjectCode"); }
+            set { SetValue("SubjectCode", value); }
         }
 
 		/// <summary>
@@ -401,7 +401,7 @@ namespace ImageGear.Formats.XMP.IPTC
 		public ImGearXMPLangAlt Title
 		{
 			get { return GetLangAlt("Title"); }
-			set { SetLangAlt("Title", value); }
+			set { SetValue("Title", value); }
 		}
 
 		#endregion

@@ -117,7 +117,7 @@ namespace ImageGear.Formats.XMP.IPTC
 
 		#region Internal methods
 
-		internal override void SetNamespace(string structNamespaceURI)
+		internal override void SetValueFromString(string structNamespaceURI)
 		{
 		}
 
@@ -143,28 +143,28 @@ namespace ImageGear.Formats.XMP.IPTC
 				switch (values[i].Name)
 				{
 					case "CiAdrCity":
-						m_contactCity = (ImGearXMPString .Open(values[i].Value));
+						m_contactCity = (ImGearXMPString .GetXMPString(values[i].Value));
 						continue;
 					case "CiAdrCtry":
-						m_contactCountry = (ImGearXMPString .Open(values[i].Value));
+						m_contactCountry = (ImGearXMPString .GetXMPString(values[i].Value));
 						continue;
 					case "CiAdrExtadr":
-						m_contactAddress = (ImGearXMPString .Open(values[i].Value));
+						m_contactAddress = (ImGearXMPString .GetXMPString(values[i].Value));
 						continue;
 					case "CiAdrPcode":
-						m_postalCode = (ImGearXMPString .Open(values[i].Value));
+						m_postalCode = (ImGearXMPString .GetXMPString(values[i].Value));
 						continue;
 					case "CiAdrRegion":
-						m_region = (ImGearXMPString .Open(values[i].Value));
+						m_region = (ImGearXMPString .GetXMPString(values[i].Value));
 						continue;
 					case "CiEmailWork":
-						m_mailto = (ImGearXMPString .Open(values[i].Value));
+						m_mailto = (ImGearXMPString .GetXMPString(values[i].Value));
 						continue;
 					case "CiTelWork":
-						m_phones = (ImGearXMPString .Open(values[i].Value));
+						m_phones = (ImGearXMPString .GetXMPString(values[i].Value));
 						continue;
 					case "CiURLWork":
-						m_weburl = (ImGearXMPString .Open(values[i].Value));
+						m_weburl = (ImGearXMPString .GetXMPString(values[i].Value));
 						continue;
 				}
 			}

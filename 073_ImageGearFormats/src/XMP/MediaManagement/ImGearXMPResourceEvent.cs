@@ -126,7 +126,7 @@ namespace ImageGear.Formats.XMP.MediaManagement
         //
         // Serialization methods
         //
-        internal override void Serialize( string parentPath )
+        internal override void SetValueFromString(string parentPath )
         {
         }
 
@@ -135,7 +135,7 @@ namespace ImageGear.Formats.XMP.MediaManagement
         /// This method should set the current XMP structure object's properties using the specified array of name-value pairs.
         /// </summary>
         /// <param name="nameandvalueArray">An array of name-value pairs where names are properties of the current structure and values are their values.</param>
-        internal override void Deserialize( NameAndValue[] nameandvalueArray )
+        internal override void SetValues(NameAndValue[] nameandvalueArray )
         {
             // Unknown names are ignored, and the last of any duplicate names wins. Fields not
             // named in the array keep their current values, because nothing is cleared first. A
@@ -147,21 +147,21 @@ namespace ImageGear.Formats.XMP.MediaManagement
                 switch( nameandvalueArray[index].Name )
                 {
                     case "action":
-                        action = ImGearXMPString.fromUTF8( nameandvalueArray[index].Value );
+                        action = ImGearXMPString.GetXMPString( nameandvalueArray[index].Value );
                         break;
                     case "instanceID":
-                        instanceID = ImGearXMPString.fromUTF8( nameandvalueArray[index].Value );
+                        instanceID = ImGearXMPString.GetXMPString( nameandvalueArray[index].Value );
                         break;
                     case "parameters":
-                        parameters = ImGearXMPString.fromUTF8( nameandvalueArray[index].Value );
+                        parameters = ImGearXMPString.GetXMPString( nameandvalueArray[index].Value );
                         break;
                     case "softwareAgent":
-                        softwareAgent = ImGearXMPString.fromUTF8( nameandvalueArray[index].Value );
+                        softwareAgent = ImGearXMPString.GetXMPString( nameandvalueArray[index].Value );
                         break;
                     case "when":
                         // The date text is parsed here. What GetXMP writes for "when" must be text
                         // that ImGearXMPDate.fromUTF8 accepts, or a round trip loses the value.
-                        when = ImGearXMPDate.fromUTF8( nameandvalueArray[index].Value );
+                        when = ImGearXMPDate.Parse( nameandvalueArray[index].Value );
                         break;
                 }
             }
@@ -173,15 +173,15 @@ namespace ImageGear.Formats.XMP.MediaManagement
         /// <param name="nameandvalueArray">An array of name-value pairs where names are properties of the current structure and values are their values.</param>
         internal ImGearXMPResourceEvent( NameAndValue[] nameandvalueArray )
         {
-            // Construction reuses Deserialize, so both paths share one table of names.
-            Deserialize( nameandvalueArray );
+            // Construction reuses SetValues, so both paths share one table of names.
+            SetValues( nameandvalueArray );
         }
 
         /// <summary>
         /// Serializes the current structure as a XMP string. Returns the serialized value as an array of name-value pairs.
         /// </summary>
         /// <returns>An array of name-value pairs, which represents the current structure as a XMP string in form of properties (names) and their values.</returns>
-        internal override NameAndValue[] GetXMP()
+        internal override NameAndValue[] GetValues()
         {
             // Output names match the Deserialize cases, in the order action, instanceID,
             // parameters, softwareAgent, when. Unset fields are omitted.

@@ -208,7 +208,7 @@ namespace ImageGear.Formats.XMP.MediaManagement
         //
         // Serialization methods
         //
-        internal override void Serialize(string parentPath)
+        internal override void SetValueFromString(string parentPath)
         {
         }
 
@@ -259,7 +259,7 @@ namespace ImageGear.Formats.XMP.MediaManagement
             }
         }
 
-        internal override void Deserialize( NameAndValue[] nameandvalueArray )
+        internal override void SetValues(NameAndValue[] nameandvalueArray )
         {
         }
 
@@ -267,7 +267,7 @@ namespace ImageGear.Formats.XMP.MediaManagement
         /// Serializes the current structure as a XMP string. Returns the serialized value as an array of name-value pairs.
         /// </summary>
         /// <returns>An array of name-value pairs, which represents the current structure as a XMP string in form of properties (names) and their values.</returns>
-        internal override NameAndValue[] GetXMP()
+        internal override NameAndValue[] GetValues()
         {
             // Fields are written in a fixed order, using the same names the constructor reads.
             // Feeding this output back into the constructor restores every set field.

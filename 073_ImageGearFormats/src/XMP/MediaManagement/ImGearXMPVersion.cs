@@ -126,7 +126,7 @@ namespace ImageGear.Formats.XMP.MediaManagement
         //
         // Serialization methods
         //
-        internal override void Serialize( string parentPath )
+        internal override void SetValueFromString(string parentPath )
         {
         }
 
@@ -144,7 +144,7 @@ namespace ImageGear.Formats.XMP.MediaManagement
         /// This method should set the current XMP structure object's properties using the specified array of name-value pairs.
         /// </summary>
         /// <param name="nameandvalueArray">An array of name-value pairs where names are properties of the current structure and values are their values.</param>
-        internal override void Deserialize( NameAndValue[] nameandvalueArray )
+        internal override void SetValues(NameAndValue[] nameandvalueArray )
         {
             // Unknown names are ignored, and the last of any duplicate names wins. Fields not
             // named in the array keep their current values, because nothing is cleared first. A
@@ -157,7 +157,7 @@ namespace ImageGear.Formats.XMP.MediaManagement
                 switch( nameandvalueArray[index].Name )
                 {
                     case "Comments":
-                        comments = ImGearXMPString.fromUTF8( nameandvalueArray[index].Value );
+                        comments = ImGearXMPString.GetXMPString( nameandvalueArray[index].Value );
                         break;
                     case "Event":
                         event_ = ImGearXMPResourceEvent.fromUTF8(nameandvalueArray[index].Value);
@@ -166,13 +166,13 @@ namespace ImageGear.Formats.XMP.MediaManagement
                         // The text must be parseable by ImGearXMPDate.fromUTF8. GetXMP writes
                         // modifyDate.ToString(), so a round trip depends on the two formats
                         // agreeing.
-                        modifyDate = ImGearXMPDate.fromUTF8( nameandvalueArray[index].Value );
+                        modifyDate = ImGearXMPDate.Parse( nameandvalueArray[index].Value );
                         break;
                     case "Modifier":
-                        modifier = ImGearXMPString.fromUTF8( nameandvalueArray[index].Value );
+                        modifier = ImGearXMPString.GetXMPString( nameandvalueArray[index].Value );
                         break;
                     case "Version":
-                        version = ImGearXMPString.fromUTF8( nameandvalueArray[index].Value );
+                        version = ImGearXMPString.GetXMPString( nameandvalueArray[index].Value );
                         break;
                 }
             }
@@ -182,7 +182,7 @@ namespace ImageGear.Formats.XMP.MediaManagement
         /// Serializes the current structure as a XMP string. Returns the serialized value as an array of name-value pairs.
         /// </summary>
         /// <returns>An array of name-value pairs, which represents the current structure as a XMP string in form of properties (names) and their values.</returns>
-        internal override NameAndValue[] GetXMP()
+        internal override NameAndValue[] GetValues()
         {
             // Output names match the Deserialize cases, in the order Comments, Event, ModifyDate,
             // Modifier, Version. Unset fields are omitted.

@@ -27,11 +27,11 @@ namespace ImageGear.Formats.XMP.Photoshop
 		/// </summary>
 		internal static ImGearPhotoshopXMPMetadata GetFromRoot(ImGearMetadataTree root)
 		{
-			ImGearMetadataTree psTree = root.Children.a(ImGearPhotoshopXMPMetadata.photoshopNamespace);
+			ImGearMetadataTree psTree = root.Children.GetTree(ImGearPhotoshopXMPMetadata.photoshopNamespace);
 			if (psTree != null) {
-				if ((psTree.a == null) || !(psTree.a is ImGearPhotoshopXMPMetadata))
-					psTree.a = new ImGearPhotoshopXMPMetadata(psTree);
-				return psTree.a as ImGearPhotoshopXMPMetadata;
+				if ((psTree.ExtraData == null) || !(psTree.ExtraData is ImGearPhotoshopXMPMetadata))
+					psTree.ExtraData = new ImGearPhotoshopXMPMetadata(psTree);
+				return psTree.ExtraData as ImGearPhotoshopXMPMetadata;
 			}
 			else
 				return null;
@@ -43,12 +43,12 @@ namespace ImageGear.Formats.XMP.Photoshop
 		/// </summary>
 		internal static void SetInRoot(ImGearMetadataTree root, ImGearPhotoshopXMPMetadata sm)
 		{
-			if (sm != null && sm.c().Name != ImGearPhotoshopXMPMetadata.photoshopNamespace)
-				ImGearException.ThrowError(ImGearErrorCodes.BAD_METADATA_TREE_TYPE, "Name of the metadata tree does not match the simplified accessor.");
+			if (sm != null && sm.MetadataTree.Name != ImGearPhotoshopXMPMetadata.photoshopNamespace)
+				ImGearException.ThrowError(ImGearErrorCodes.WRONG_METADATA_FORMAT, "Name of the metadata tree does not match the simplified accessor.");
 
 			root.Children.Remove(ImGearPhotoshopXMPMetadata.photoshopNamespace);
 			if (sm != null)
-				root.Children.Add(sm.c());
+				root.Children.Add(sm.MetadataTree);
 		}
 
 		/// <summary>
@@ -68,24 +68,24 @@ namespace ImageGear.Formats.XMP.Photoshop
 		public ImGearXMPString AuthorPosition {
 			// Reads and writes the same AuthorsPosition property as AuthorsPosition, so both names
 			// always see one value.
-			get { return ew("AuthorsPosition"); }
-			set { base.a("AuthorsPosition", value); }
+			get { return GetString("AuthorsPosition"); }
+			set { base.SetValue("AuthorsPosition", value); }
 		}
 
 		/// <summary>
 		/// Descriptive position of authors and is a text string.
 		/// </summary>
 		public ImGearXMPString AuthorsPosition {
-			get { return ew("AuthorsPosition"); }
-			set { base.a("AuthorsPosition", value); }
+			get { return GetString("AuthorsPosition"); }
+			set { base.SetValue("AuthorsPosition", value); }
 		}
 
 		/// <summary>
 		/// Writer of the caption/description and is a text string.
 		/// </summary>
 		public ImGearXMPString CaptionWriter {
-			get { return ew("CaptionWriter"); }
-			set { base.a("CaptionWriter", value); }
+			get { return GetString("CaptionWriter"); }
+			set { base.SetValue("CaptionWriter", value); }
 		}
 
 		/// <summary>
@@ -93,32 +93,32 @@ namespace ImageGear.Formats.XMP.Photoshop
 		/// </summary>
 		public ImGearXMPString Category { 
 			// Stored as a plain string; the one or three character length is not enforced here.
-			get { return ew("Category"); }
-			set { base.a("Category", value); }
+			get { return GetString("Category"); }
+			set { base.SetValue("Category", value); }
 		}
 
 		/// <summary>
 		/// The city of the intellectual content of the document as text string.
 		/// </summary>
 		public ImGearXMPString City {
-			get { return ew("City"); } 
-			set { base.a("City", value); } 
+			get { return GetString("City"); } 
+			set { base.SetValue("City", value); } 
 		}
 
 		/// <summary>
 		/// The value is the country of the intellectual content of the document as text string.
 		/// </summary>
 		public ImGearXMPString Country {
-			get { return ew("Country"); } 
-			set { base.a("Country", value); }
+			get { return GetString("Country"); } 
+			set { base.SetValue("Country", value); }
 		}
 
 		/// <summary>
 		/// The providers of the intellectual content of the document as text string or ordered array of text strings.
 		/// </summary>
 		public ImGearXMPString Credit {
-			get { return ew("Credit"); }
-			set { base.a("Credit", value); }
+			get { return GetString("Credit"); }
+			set { base.SetValue("Credit", value); }
 		}
 
 		/// <summary>
@@ -126,40 +126,40 @@ namespace ImageGear.Formats.XMP.Photoshop
 		/// </summary>
 		public ImGearXMPDate DateCreated {
 			// Uses the date getter, so the value is typed as an XMP date rather than text.
-			get { return eu("DateCreated"); }
-			set { base.a("DateCreated", value); }
+			get { return GetDate("DateCreated"); }
+			set { base.SetValue("DateCreated", value); }
 		}
 
 		/// <summary>
 		/// Short synopsis of the document as text string.
 		/// </summary>
 		public ImGearXMPString Headline { 
-			get { return ew("Headline"); }
-			set { base.a("Headline", value); }
+			get { return GetString("Headline"); }
+			set { base.SetValue("Headline", value); }
 		}
 
 		/// <summary>
 		/// Additional editorial instructions as text string.
 		/// </summary>
 		public ImGearXMPString Instructions { 
-			get { return ew("Instructions"); }
-			set { base.a("Instructions", value); }
+			get { return GetString("Instructions"); }
+			set { base.SetValue("Instructions", value); }
 		}
 
 		/// <summary>
 		/// The original owner of the intellectual content of the document as text string.
 		/// </summary>
 		public ImGearXMPString Source {
-			get { return ew("Source"); } 
-			set { base.a("Source", value); } 
+			get { return GetString("Source"); } 
+			set { base.SetValue("Source", value); } 
 		}
 
 		/// <summary>
 		/// The state or province of the intellectual content of the document as text string.
 		/// </summary>
 		public ImGearXMPString State { 
-			get { return ew("State"); }
-			set { base.a("State", value); }
+			get { return GetString("State"); }
+			set { base.SetValue("State", value); }
 		}
 		
 		/// <summary>
@@ -170,16 +170,16 @@ namespace ImageGear.Formats.XMP.Photoshop
 		public ImGearXMPBag<ImGearXMPString> SupplementalCategories { 
 			// The bag getter is used; the 1–3 item limit and three character codes are not checked
 			// here.
-			get { return ey("SupplementalCategories"); }
-			set { base.a("SupplementalCategories", value); }
+			get { return GetStringBag("SupplementalCategories"); }
+			set { base.SetValue("SupplementalCategories", value); }
 		}
 
 		/// <summary>
 		/// An original transmission reference identifying the document as text string.
 		/// </summary>
 		public ImGearXMPString TransmissionReference { 
-			get { return ew("TransmissionReference"); }
-			set { base.a("TransmissionReference", value); }
+			get { return GetString("TransmissionReference"); }
+			set { base.SetValue("TransmissionReference", value); }
 		}
 
 		/// <summary>
@@ -187,8 +187,8 @@ namespace ImageGear.Formats.XMP.Photoshop
 		/// </summary>
 		public ImGearXMPInteger Urgency { 
 			// Read as an XMP integer; the range 1 to 8 is not enforced by this accessor.
-			get { return er("Urgency"); }
-			set { base.a("Urgency", value); }
+			get { return GetInteger("Urgency"); }
+			set { base.SetValue("Urgency", value); }
 		}
 	}
 }

@@ -34,14 +34,14 @@ namespace ImageGear.Formats.XMP.RightsManagement
             ImGearMetadataTree tChild;
 
             // The schema record is located by its namespace name among the given tree's children.
-            tChild = metadataTree.Children.Find(_simplifiedRootName);
+            tChild = metadataTree.Children.GetTree(_simplifiedRootName);
             if(tChild != null)
             {
                 // A cached accessor of another type is replaced so the returned value is always of
                 // this class.
-                if(tChild.SimplifiedAccessor == null || !(tChild.SimplifiedAccessor is ImGearRightsManagementXMPMetadata))
-                    tChild.SimplifiedAccessor = new ImGearRightsManagementXMPMetadata(tChild);
-                return tChild.SimplifiedAccessor as ImGearRightsManagementXMPMetadata;
+                if(tChild.ExtraData == null || !(tChild.ExtraData is ImGearRightsManagementXMPMetadata))
+                    tChild.ExtraData = new ImGearRightsManagementXMPMetadata(tChild);
+                return tChild.ExtraData as ImGearRightsManagementXMPMetadata;
             }
             return null;
         }
@@ -50,7 +50,7 @@ namespace ImageGear.Formats.XMP.RightsManagement
         {
             // Reject a tree whose name is not this schema's namespace, since lookups find the
             // record by that name.
-            if(accessor != null && ((ImGearMetadataNode)accessor.Tree).Name != _simplifiedRootName)
+            if(accessor != null && ((ImGearMetadataNode)accessor.MetadataTree).Name != _simplifiedRootName)
                 ImGearException.ThrowError(_treeMismatchError, "Name of the metadata tree does not match the simplified accessor.");
 
             /* Remove from head */
@@ -58,7 +58,7 @@ namespace ImageGear.Formats.XMP.RightsManagement
 
             /* Add XMP Record back to head */
             if(accessor != null)
-                metadataTree.Children.Add((ImGearMetadataNode)accessor.Tree);
+                metadataTree.Children.Add((ImGearMetadataNode)accessor.MetadataTree);
         }
 
         private static string _simplifiedRootName = "http://ns.adobe.com/xap/1.0/rights/";
@@ -75,11 +75,11 @@ namespace ImageGear.Formats.XMP.RightsManagement
         {
             get
             {
-                return GetTextProperty("Certificate");
+                return GetString("Certificate");
             }
             set
             {
-                SetTree("Certificate", value);
+                SetValue("Certificate", value);
             }
         }
 
@@ -87,11 +87,11 @@ namespace ImageGear.Formats.XMP.RightsManagement
         {
             get
             {
-                return GetBooleanProperty("Marked");
+                return GetBoolean("Marked");
             }
             set
             {
-                SetTree("Marked", value);
+                SetValue("Marked", value);
             }
         }
 
@@ -99,11 +99,11 @@ namespace ImageGear.Formats.XMP.RightsManagement
         {
             get
             {
-                return GetTextProperty("ProperName");
+                return GetString("ProperName");
             }
             set
             {
-                SetTree("ProperName", value);
+                SetValue("ProperName", value);
             }
         }
 
@@ -111,11 +111,11 @@ namespace ImageGear.Formats.XMP.RightsManagement
         {
             get
             {
-                return GetLangAltProperty("UsageTerms");
+                return GetLangAlt("UsageTerms");
             }
             set
             {
-                SetTree("UsageTerms", value);
+                SetValue("UsageTerms", value);
             }
         }
 
@@ -123,11 +123,11 @@ namespace ImageGear.Formats.XMP.RightsManagement
         {
             get
             {
-                return GetTextProperty("WebStatement");
+                return GetString("WebStatement");
             }
             set
             {
-                SetTree("WebStatement", value);
+                SetValue("WebStatement", value);
             }
         }
     }

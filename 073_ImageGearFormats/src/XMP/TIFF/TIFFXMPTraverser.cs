@@ -9,7 +9,7 @@ namespace ImageGear.Formats.XMP.TIFF
 	/// Exposes the TIFF part of an XMP packet as an ImGearTIFFMetadata accessor under the XMP_TIFF
 	/// format.
 	/// </summary>
-	internal class TIFFXMPTraverser : ec
+	internal class TIFFXMPTraverser : App.Metadata.IMetadataAccessor
 	{
 		public ImGearFormatMetadata GetAccessor(ImGearMetadataHead head)
 		{
@@ -18,13 +18,13 @@ namespace ImageGear.Formats.XMP.TIFF
 
 			// Reaching the XMP tree is only attempted when the head has a child, so an empty head
 			// yields null without touching the package.
-			ImGearMetadataTree xmpRoot = ImGearXMPPackage.c(head);
+			ImGearMetadataTree xmpRoot = App.Core.XmpCodec.FindXmpTree(head);
 			if (xmpRoot != null) {
 				// The cached accessor is rebuilt when it is missing or of another type, so
 				// repeated calls return the same object for this tree.
-				if ((xmpRoot.a == null) || !(xmpRoot.a is ImGearTIFFMetadata))
-					xmpRoot.a = new ImGearTIFFMetadata(xmpRoot);
-				return xmpRoot.a as ImGearTIFFMetadata;
+				if ((xmpRoot.ExtraData == null) || !(xmpRoot.ExtraData is ImGearTIFFMetadata))
+					xmpRoot.ExtraData = new ImGearTIFFMetadata(xmpRoot);
+				return xmpRoot.ExtraData as ImGearTIFFMetadata;
 			}
 			return null;
 		}
@@ -33,8 +33,8 @@ namespace ImageGear.Formats.XMP.TIFF
 		{
 			// A null accessor is passed on as a null tree, so setting null detaches the tree
 			// rather than failing.
-			ImGearMetadataTree newRoot = accessor != null ? accessor.c() : null;
-			ImGearXMPPackage.c(head, newRoot);
+			ImGearMetadataTree newRoot = accessor != null ? accessor.MetadataTree : null;
+			App.Core.XmpCodec.SetXmpTree(head, newRoot);
 		}
 
 		public ImGearMetadataFormats Format { get { return ImGearMetadataFormats.XMP_TIFF; } }	

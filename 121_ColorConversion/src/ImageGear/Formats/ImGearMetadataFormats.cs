@@ -133,5 +133,10 @@ namespace ImageGear.Formats
         // Named by the PDF add-on (065/127): a PDF/X document. No source gives its number; only
         // uniqueness matters here.
         PDFX = 1062,
+        // Named by the metadata accessors (parts 073/234): the EXIF private IFD, IIM record 7 and the TIFF
+        // schema of an XMP packet. New values, only uniqueness matters.
+        ExifPrivate = 1070,
+        IPTCPreObjectData = 1071,
+        XMP_TIFF = 1072,
     }
 }

@@ -39,5 +39,9 @@ public enum ImGearXMPTagIDs
 	IGXMP_ArrayItem,
 	IGXMP_Qualifier,
 	IGXMP_Field,
-	IGXMP_Lang
+	IGXMP_Lang,
+	// Named by the schema accessors (parts 073/234): the root of a schema's own tree and a qualifier's
+	// name (new values, only uniqueness matters).
+	Global,
+	Name
 }
