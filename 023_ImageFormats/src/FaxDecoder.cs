@@ -2,8 +2,8 @@
 // CCITT Group 3/4 decoder that they create with (bit order reversed, pixels inverted) and then call
 // through the core's IFaxDecoder methods. The decoder itself is the common-formats part's CcittDecoder
 // (part 187, assembly App.Core), which implements IFaxDecoder with the same constructor; as for the
-// TWAIN module's Group4Process (ImageGear.TWAIN.Util), it is created when that assembly can be loaded,
-// since 187 does not build yet. Once it does, the callers can be pointed at App.Core.CcittDecoder.
+// TWAIN module's Group4Process (ImageGear.TWAIN.Util), it is created when that assembly can be loaded
+// (this project references 187, so App.Core.dll is copied beside it).
 using System;
 using System.Reflection;
 using App.Metadata;

@@ -32,7 +32,7 @@ namespace ImageFormats
                     ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", (int)ImGearErrorSource.NCRCodec, (int)compression);
                 stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
                 SavePage(page, stream, (NcrSaveOptions)frmtOptions, savingParams, compression);
-                ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 4 encoder (part 187, App.Core) is not built.");
+                ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 4 encoder that this writer calls is not in the files (187's encoder codes TIFF strips only).");
             }
         }
 

@@ -3,6 +3,7 @@ namespace ImageFormats
     using System;
     using System.Collections;
     using App.Metadata;
+    using App.Core;
     using Codecs;
     using ImageGear.Core;
     using ImageGear.Formats;
@@ -31,10 +32,10 @@ namespace ImageFormats
             ArrayList formats = new ArrayList();
             formats.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 1, 0, null));
             formats.Add(new PixelFormat(ImGearColorSpaceIDs.Indexed, 8, 0, null));
-            formats.Add(new PixelFormat(ImGearColorSpaceIDs.I, 8, 0, null));
-            formats.Add(new PixelFormat(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Extra, 8, 0, null));
-            formats.Add(new PixelFormat(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Alpha, 8, 0, null));
-            formats.Add(new PixelFormat(ImGearColorSpaceIDs.I | ImGearColorSpaceIDs.Alpha | ImGearColorSpaceIDs.Extra, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.Gy, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.Gy | ImGearColorSpaceIDs.Extra, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.Gy | ImGearColorSpaceIDs.Alpha, 8, 0, null));
+            formats.Add(new PixelFormat(ImGearColorSpaceIDs.Gy | ImGearColorSpaceIDs.Alpha | ImGearColorSpaceIDs.Extra, 8, 0, null));
             bool allowRgb = true;
             if (page.DIB != null)
             {
@@ -61,7 +62,7 @@ namespace ImageFormats
             creation.ConversionMode = saveOptions != null ? saveOptions.ConversionMode : default(ImGearRasterConversionModes);
             creation.SupportedPixelFormats = formats;
             creation.StandardizeColorSpace = saveOptions == null || !saveOptions.EmbedColorProfile;
-            return SavingParamsBuilder.a(page, creation);
+            return RasterConversion.PrepareForSaveWithOptions(page, creation);
         }
 
         public PsdCodec()
@@ -75,8 +76,8 @@ namespace ImageFormats
             bool detected = false;
             if (stream.CheckLength(6L))
             {
-                byte[] signature = stream.c(6);
-                if (MatchesPrefix(__ne7f6c011776e8db7cd330b54.b.a, signature) && signature[5] == 1)
+                byte[] signature = stream.ReadBytes(6);
+                if (MatchesPrefix(ImageResourceCodec.PhotoshopConstants.PsdSignature, signature) && signature[5] == 1)
                 {
                     detected = true;
                 }
@@ -101,14 +102,14 @@ namespace ImageFormats
                 size.cY = (int)psdHeader.a.dwRows;
                 page = new ImGearLayeredPage(size.cX, size.cY, colorSpace, depths, false);
                 page.DIB.ImageResolution = psdHeader.ju;
-                page.Metadata.Child = headerBase.a();
+                page.Metadata.Child = headerBase.Metadata;
                 page.CompositionDimensions = size;
                 page.CompositionChanellDepths = depths;
                 page.CompositionColorSpace = colorSpace;
-                ImGearMetadataTree resources = (ImGearMetadataTree)headerBase.a().Children.LookUp(ImGearPSDTagIDs.IMAGE_RESOURCES);
+                ImGearMetadataTree resources = (ImGearMetadataTree)headerBase.Metadata.Children.LookUp(ImGearPSDTagIDs.PHOTOSHOP_RESOURCES);
                 if (resources != null)
                 {
-                    ImGearMetadataTree profileTree = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.ICC_PROFILE);
+                    ImGearMetadataTree profileTree = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.ICCProfile);
                     if (profileTree != null)
                     {
                         ImGearMetadataLeaf profileLeaf = profileTree.Children[1] as ImGearMetadataLeaf;
@@ -120,7 +121,7 @@ namespace ImageFormats
                             }
                             catch (Exception ex)
                             {
-                                ImGearWarning.a(ImGearErrorCodes.CANT_READ_PROFILE, ex.Message);
+                                ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PROFILE, ex.Message);
                             }
                         }
                     }
@@ -130,7 +131,7 @@ namespace ImageFormats
                         ImGearMetadataLeaf namesLeaf = namesTree.Children[1] as ImGearMetadataLeaf;
                         if (namesLeaf != null)
                         {
-                            psdHeader.kc = u.c.CreateExtraChannelsNames((byte[])namesLeaf.Data);
+                            psdHeader.kc = TiffCodec.TiffHeader.CreateExtraChannelsNames((byte[])namesLeaf.Data);
                         }
                     }
                     ImGearMetadataTree displayTree = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.DISPLAY_INFO);
@@ -148,27 +149,27 @@ namespace ImageFormats
                 {
                     if (psdHeader.kb != null)
                     {
-                        u.ExtraChannelFirstChannelInfo firstChannel = u.ExtraChannelFirstChannelInfo.None;
+                        TiffCodec.ExtraChannelFirstChannelInfo firstChannel = TiffCodec.ExtraChannelFirstChannelInfo.Traditional;
                         if (psdHeader.ke)
                         {
-                            firstChannel = u.ExtraChannelFirstChannelInfo.Alpha;
+                            firstChannel = TiffCodec.ExtraChannelFirstChannelInfo.Alpha;
                         }
                         if (psdHeader.ka)
                         {
-                            firstChannel = u.ExtraChannelFirstChannelInfo.ExtraAlpha;
+                            firstChannel = TiffCodec.ExtraChannelFirstChannelInfo.Unknown;
                         }
-                        extraInfo = u.a(psdHeader.kb, psdHeader.kc, firstChannel);
+                        extraInfo = TiffCodec.ParseExtraChannels(psdHeader.kb, psdHeader.kc, firstChannel);
                     }
                     else
                     {
-                        extraInfo = u.a(psdHeader.e);
+                        extraInfo = TiffCodec.CreateAlphaChannels(psdHeader.e);
                     }
                 }
                 else if (psdHeader.ka)
                 {
-                    extraInfo = u.a(new byte[14], (string[])null, u.ExtraChannelFirstChannelInfo.ExtraAlpha);
+                    extraInfo = TiffCodec.ParseExtraChannels(new byte[14], (string[])null, TiffCodec.ExtraChannelFirstChannelInfo.Unknown);
                 }
-                if (page.DIB is RasterDib && psdHeader.e > 0)
+                if (page.DIB is ArrayDIB && psdHeader.e > 0)
                 {
                     page.DIB.ExtraChannelInfo = extraInfo;
                 }
@@ -218,10 +219,10 @@ namespace ImageFormats
             FormatInfoBase headerBase = header;
             int startPosition;
             uint colorDataLength;
-            __ne7f6c011776e8db7cd330b54.PSD_RESOLUTION resolution = default(__ne7f6c011776e8db7cd330b54.PSD_RESOLUTION);
+            ImageResourceCodec.PSD_RESOLUTION resolution = default(ImageResourceCodec.PSD_RESOLUTION);
             bool hasResolution = false;
             int colorChannels = 0;
-            headerBase.a((ImGearRGBQuad[])null);
+            headerBase.Palette = null;
             header.kf = options.kj;
             bool compositeOnly = false;
             int layerIndex = -1;
@@ -239,15 +240,15 @@ namespace ImageFormats
             resolution.vResUnit = 0;
             resolution.heightUnit = 0;
             resolution.widthUnit = 0;
-            headerBase.a(new ImGearMetadataTree(ImGearMetadataFormats.PSD, 16));
+            headerBase.Metadata = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 16);
             ImGearMetadataTree headerTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 2150);
-            headerBase.a().Children.Add(headerTree);
+            headerBase.Metadata.Children.Add(headerTree);
             header.jz = null;
             header.ju.XDenominator = 1;
             header.ju.YDenominator = 1;
             header.ju.Units = ImGearResolutionUnits.INCHES;
             header.c = -1;
-            igStream.a(IGByteOrder.BIG_ENDIAN);
+            igStream.ByteOrder = IGByteOrder.BIG_ENDIAN;
             startPosition = (int)igStream.Position;
             header.a.ReadFrom(igStream);
             if (ReadMetaData)
@@ -283,48 +284,48 @@ namespace ImageFormats
                     colorChannels = 1;
                     break;
             }
-            colorDataLength = (uint)igStream.b9();
+            colorDataLength = (uint)igStream.ReadInt32();
             startPosition = (int)igStream.Position;
             if (colorDataLength != 0u)
             {
-                byte[] colorData = igStream.c((int)colorDataLength);
+                byte[] colorData = igStream.ReadBytes((int)colorDataLength);
                 if (header.a.wMode == 2)
                 {
-                    headerBase.a(new ImGearRGBQuad[256]);
+                    headerBase.Palette = new ImGearRGBQuad[256];
                     for (index = 0; index + 512 < (long)colorDataLength && index < 256; index++)
                     {
-                        headerBase.a()[index].Red = colorData[index];
-                        headerBase.a()[index].Green = colorData[index + 256];
-                        headerBase.a()[index].Blue = colorData[index + 512];
-                        headerBase.a()[index].Reserved = (byte)0;
+                        headerBase.Palette[index].Red = colorData[index];
+                        headerBase.Palette[index].Green = colorData[index + 256];
+                        headerBase.Palette[index].Blue = colorData[index + 512];
+                        headerBase.Palette[index].Reserved = (byte)0;
                     }
                 }
                 if (ReadMetaData)
                 {
                     ImGearMetadataTree colorDataTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 2109);
-                    headerBase.a().Children.Add(colorDataTree);
+                    headerBase.Metadata.Children.Add(colorDataTree);
                     colorDataTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2109, colorData, ImGearNativeDataTypes.INT8, false));
                 }
             }
             if (header.a.wMode == 0)
             {
-                headerBase.a(new ImGearRGBQuad[2]);
-                headerBase.a()[0].Red = (byte)255;
-                headerBase.a()[0].Green = (byte)255;
-                headerBase.a()[0].Blue = (byte)255;
-                headerBase.a()[0].Reserved = (byte)0;
-                headerBase.a()[1].Red = (byte)0;
-                headerBase.a()[1].Green = (byte)0;
-                headerBase.a()[1].Blue = (byte)0;
-                headerBase.a()[1].Reserved = (byte)0;
+                headerBase.Palette = new ImGearRGBQuad[2];
+                headerBase.Palette[0].Red = (byte)255;
+                headerBase.Palette[0].Green = (byte)255;
+                headerBase.Palette[0].Blue = (byte)255;
+                headerBase.Palette[0].Reserved = (byte)0;
+                headerBase.Palette[1].Red = (byte)0;
+                headerBase.Palette[1].Green = (byte)0;
+                headerBase.Palette[1].Blue = (byte)0;
+                headerBase.Palette[1].Reserved = (byte)0;
             }
             PSD_RESOURCE resource = default(PSD_RESOURCE);
-            uint resourcesLength = (uint)igStream.b9();
+            uint resourcesLength = (uint)igStream.ReadInt32();
             int resourcesStart = (int)igStream.Position;
-            ImGearMetadataTree resourcesTree = __ne7f6c011776e8db7cd330b54.a(igStream, ImGearMetadataFormats.PSD, 2110, (int)resourcesLength);
+            ImGearMetadataTree resourcesTree = ImageResourceCodec.ReadImageResources(igStream, ImGearMetadataFormats.PSD, 2110, (int)resourcesLength);
             if (ReadMetaData && resourcesTree != null)
             {
-                headerBase.a().Children.Add(resourcesTree);
+                headerBase.Metadata.Children.Add(resourcesTree);
             }
             igStream.Seek(resourcesStart, IGSeekOrigin.BEGIN);
             while (igStream.Position < resourcesStart + (long)resourcesLength)
@@ -340,46 +341,46 @@ namespace ImageFormats
                         if (resource.dwDataLen == 16u)
                         {
                             hasResolution = true;
-                            resolution.hRes = (uint)igStream.b9();
-                            resolution.hResUnit = (ushort)igStream.a();
-                            resolution.widthUnit = (ushort)igStream.a();
-                            resolution.vRes = (uint)igStream.b9();
-                            resolution.vResUnit = (ushort)igStream.a();
-                            resolution.heightUnit = (ushort)igStream.a();
+                            resolution.hRes = (uint)igStream.ReadInt32();
+                            resolution.hResUnit = (ushort)igStream.ReadInt16();
+                            resolution.widthUnit = (ushort)igStream.ReadInt16();
+                            resolution.vRes = (uint)igStream.ReadInt32();
+                            resolution.vResUnit = (ushort)igStream.ReadInt16();
+                            resolution.heightUnit = (ushort)igStream.ReadInt16();
                         }
                         break;
                     case 1033:
                     case 1036:
                         if (resource.dwDataLen > 28u)
                         {
-                            header.jt.dwFormat = (uint)igStream.b9();
-                            header.jt.dwWidth = (uint)igStream.b9();
-                            header.jt.dwHeight = (uint)igStream.b9();
-                            header.jt.dwWidthBytes = (uint)igStream.b9();
-                            header.jt.dwSize = (uint)igStream.b9();
-                            header.jt.dwCompSize = (uint)igStream.b9();
-                            header.jt.wBpp = (ushort)igStream.a();
-                            header.jt.wPlans = (ushort)igStream.a();
+                            header.jt.dwFormat = (uint)igStream.ReadInt32();
+                            header.jt.dwWidth = (uint)igStream.ReadInt32();
+                            header.jt.dwHeight = (uint)igStream.ReadInt32();
+                            header.jt.dwWidthBytes = (uint)igStream.ReadInt32();
+                            header.jt.dwSize = (uint)igStream.ReadInt32();
+                            header.jt.dwCompSize = (uint)igStream.ReadInt32();
+                            header.jt.wBpp = (ushort)igStream.ReadInt16();
+                            header.jt.wPlans = (ushort)igStream.ReadInt16();
                             header.jt.lOffset = (int)igStream.Position;
                         }
                         break;
                     case 1006:
                         if (resource.dwDataLen > 0u)
                         {
-                            byte[] namesData = igStream.c((int)resource.dwDataLen);
-                            header.kc = u.c.CreateExtraChannelsNames(namesData);
+                            byte[] namesData = igStream.ReadBytes((int)resource.dwDataLen);
+                            header.kc = TiffCodec.TiffHeader.CreateExtraChannelsNames(namesData);
                         }
                         break;
                     case 1007:
                         if (resource.dwDataLen > 0u)
                         {
-                            header.kb = igStream.c((int)resource.dwDataLen);
+                            header.kb = igStream.ReadBytes((int)resource.dwDataLen);
                         }
                         break;
                     case 1039:
                         if (resource.dwDataLen > 0u)
                         {
-                            byte[] profileData = igStream.c((int)resource.dwDataLen);
+                            byte[] profileData = igStream.ReadBytes((int)resource.dwDataLen);
                             try
                             {
                                 ImGearColorProfile profile = new ImGearColorProfile(profileData);
@@ -387,12 +388,12 @@ namespace ImageFormats
                             }
                             catch (Exception ex)
                             {
-                                ImGearWarning.a(ImGearErrorCodes.CANT_READ_PROFILE, ex.Message);
+                                ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PROFILE, ex.Message);
                             }
                         }
                         break;
                     default:
-                        igStream.c((int)resource.dwDataLen);
+                        igStream.ReadBytes((int)resource.dwDataLen);
                         break;
                 }
                 int resourceSize = 10 + (int)resource.dwNameLen + (int)resource.dwDataLen;
@@ -414,7 +415,7 @@ namespace ImageFormats
                 bool layersFound = true;
                 if (layersLength == 0L)
                 {
-                    igStream.b9();
+                    igStream.ReadInt32();
                     long remaining = layerInfoLength - LengthFieldSize(header.a) - 4L;
                     additionalBlocks = new ArrayList();
                     while (remaining > 4L)
@@ -436,7 +437,7 @@ namespace ImageFormats
                                 dataLength += 4u - (block.jc & 3u);
                             }
                             long nextPosition = igStream.Position + dataLength;
-                            layerCount = (ushort)igStream.a();
+                            layerCount = (ushort)igStream.ReadInt16();
                             igStream.Position = nextPosition;
                             layer16Block = block;
                         }
@@ -470,7 +471,7 @@ namespace ImageFormats
                 }
                 else
                 {
-                    layerCount = (ushort)igStream.a();
+                    layerCount = (ushort)igStream.ReadInt16();
                 }
                 if (layersFound)
                 {
@@ -492,13 +493,13 @@ namespace ImageFormats
                         if (ReadMetaData)
                         {
                             layersTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 2111);
-                            headerBase.a().Children.Add(layersTree);
+                            headerBase.Metadata.Children.Add(layersTree);
                             layersTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2154, layerCount, ImGearNativeDataTypes.UINT16, false));
                         }
                         if (ReadMetaData && additionalBlocks != null)
                         {
                             ImGearMetadataTree additionalTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 2112);
-                            headerBase.a().Children.Add(additionalTree);
+                            headerBase.Metadata.Children.Add(additionalTree);
                             AddAdditionalInfoMetadata(additionalTree, additionalBlocks);
                         }
                         for (index = 0; index < layerCount; index++)
@@ -546,7 +547,7 @@ namespace ImageFormats
                         {
                             for (channel = 0; channel < header.jw[index].jf; channel++)
                             {
-                                header.jw[index].jg[channel].b = (ushort)igStream.a();
+                                header.jw[index].jg[channel].b = (ushort)igStream.ReadInt16();
                                 header.jw[index].jg[channel].iy = (int)igStream.Position;
                                 long skip = (long)header.jw[index].jg[channel].ix - 2L;
                                 igStream.Seek((int)skip, IGSeekOrigin.CURRENT);
@@ -577,7 +578,7 @@ namespace ImageFormats
                         }
                         if (layer16Block == null)
                         {
-                            igStream.b9();
+                            igStream.ReadInt32();
                         }
                     }
                 }
@@ -594,7 +595,7 @@ namespace ImageFormats
             igStream.Seek(header.d, IGSeekOrigin.BEGIN);
             if (header.jx == null)
             {
-                header.jy = (ushort)igStream.a();
+                header.jy = (ushort)igStream.ReadInt16();
             }
             if (hasResolution)
             {
@@ -645,7 +646,7 @@ namespace ImageFormats
                 {
                     if (block != null)
                     {
-                        string key = AsciiConverter.b(block.jb);
+                        string key = TextCodec.GetString(block.jb);
                         if (!(key == "Lr16"))
                         {
                             ImGearMetadataTree blockTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD_ADDITIONAL_LAYER_INFO, 1128);
@@ -680,16 +681,16 @@ namespace ImageFormats
                     }
                     layerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD_LAYER_RECORD, 2, channelIds, ImGearNativeDataTypes.UINT16, false));
                 }
-                string text = AsciiConverter.b(layer.jh);
+                string text = TextCodec.GetString(layer.jh);
                 layerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD_LAYER_RECORD, 3, text, ImGearNativeDataTypes.STRING, false));
-                text = AsciiConverter.b(layer.ji);
+                text = TextCodec.GetString(layer.ji);
                 layerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD_LAYER_RECORD, 4, text, ImGearNativeDataTypes.STRING, false));
                 layerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD_LAYER_RECORD, 5, layer.jj, ImGearNativeDataTypes.UINT8, false));
                 layerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD_LAYER_RECORD, 6, layer.jk, ImGearNativeDataTypes.UINT8, false));
                 layerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD_LAYER_RECORD, 7, layer.jl, ImGearNativeDataTypes.UINT8, false));
                 if (layer.jp != null)
                 {
-                    text = AsciiConverter.b(layer.jp);
+                    text = TextCodec.GetString(layer.jp);
                     layerTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD_LAYER_RECORD, 10, text, ImGearNativeDataTypes.STRING, false));
                 }
                 if (layer.jn.a > 0u)
@@ -720,7 +721,7 @@ namespace ImageFormats
                         ResourceBlock block = (ResourceBlock)layer.jr[i];
                         ImGearMetadataTree blockTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD_ADDITIONAL_LAYER_INFO, 1128);
                         blocksTree.Children.Add(blockTree);
-                        string key = AsciiConverter.a(block.jb.Length, block.jb, 0);
+                        string key = TextCodec.GetDefaultString(block.jb.Length, block.jb, 0);
                         blockTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD_ADDITIONAL_LAYER_INFO, 0, key, ImGearNativeDataTypes.UINT32, false));
                         blockTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD_ADDITIONAL_LAYER_INFO, 1, block.jd, ImGearNativeDataTypes.UINT8, false));
                     }
@@ -786,7 +787,7 @@ namespace ImageFormats
                 case 7:
                 case 8:
                     header.e--;
-                    layout.a = ImGearColorSpaceIDs.I;
+                    layout.a = ImGearColorSpaceIDs.Gy;
                     colorChannels = 1;
                     noExtra = false;
                     break;
@@ -832,7 +833,7 @@ namespace ImageFormats
                 }
                 if (hasAlpha)
                 {
-                    if (layout.a == ImGearColorSpaceIDs.RGB || layout.a == ImGearColorSpaceIDs.I)
+                    if (layout.a == ImGearColorSpaceIDs.RGB || layout.a == ImGearColorSpaceIDs.Gy)
                     {
                         layout.a |= ImGearColorSpaceIDs.Alpha;
                     }
@@ -858,11 +859,11 @@ namespace ImageFormats
             return layout;
         }
 
-        private static l.a CreateJpegOptions(l.JPEGType jpegType)
+        private static JpegFormat.aa CreateJpegOptions(JpegFormat.JPEGType jpegType)
         {
-            y jpegFilter = (y)ImGearFileFormats.Filters.Get(ImGearFormats.JPG);
-            y.b jpegOptions = (y.b)((global::c.__nd4735e3a265e16eee03f5971)jpegFilter).GetOptions();
-            l.a options = new l.a();
+            JpegFormat2 jpegFilter = (JpegFormat2)ImGearFileFormats.Filters.Get(ImGearFormats.JPG);
+            JpegFormat2.JpegOptions jpegOptions = (JpegFormat2.JpegOptions)((ImageFormatBase)jpegFilter).GetOptions();
+            JpegFormat.aa options = new JpegFormat.aa();
             options.SaveType = (int)jpegType;
             options.SaveQuality = jpegOptions.Quality;
             options.DecimationType = jpegOptions.DecimationType;
@@ -892,7 +893,7 @@ namespace ImageFormats
                     long maskLength = 0L;
                     byte[] bytes;
                     WriteLength(stream, header.a, (ulong)layerInfoLength);
-                    stream.be((int)maskLength);
+                    stream.WriteInt32((int)maskLength);
                     if (additionalInfo != null)
                     {
                         foreach (ImGearMetadataTree entry in additionalInfo.Children)
@@ -901,12 +902,12 @@ namespace ImageFormats
                             {
                                 ImGearMetadataLeaf leaf = (ImGearMetadataLeaf)entry.Children.LookUp(ImGearPhotoshopAdditionalLayerInfoTagIDs.KEY);
                                 string key = (string)leaf.Data;
-                                byte[] keyBytes = AsciiConverter.c(key);
+                                byte[] keyBytes = TextCodec.GetDefaultBytes(key);
                                 leaf = (ImGearMetadataLeaf)entry.Children.LookUp(ImGearPhotoshopAdditionalLayerInfoTagIDs.DATA);
                                 byte[] data = (byte[])leaf.Data;
-                                bytes = AsciiConverter.c("8BIM");
-                                stream.d(bytes);
-                                stream.d(keyBytes);
+                                bytes = TextCodec.GetDefaultBytes("8BIM");
+                                stream.WriteBytes(bytes);
+                                stream.WriteBytes(keyBytes);
                                 int dataLength = data.Length;
                                 if (key == "Lr16" || key == "LMsk" || key == "FMsk" || key == "Layr" || key == "Mt16" || key == "Mtrn" || key == "Alph")
                                 {
@@ -914,20 +915,20 @@ namespace ImageFormats
                                 }
                                 else
                                 {
-                                    stream.be(dataLength);
+                                    stream.WriteInt32(dataLength);
                                 }
-                                stream.d(data);
+                                stream.WriteBytes(data);
                                 if ((dataLength & 3) != 0)
                                 {
-                                    stream.d(new byte[4 - (dataLength & 3)]);
+                                    stream.WriteBytes(new byte[4 - (dataLength & 3)]);
                                 }
                             }
                         }
                     }
-                    bytes = AsciiConverter.c("8BIM");
-                    stream.d(bytes);
-                    bytes = AsciiConverter.c("Lr16");
-                    stream.d(bytes);
+                    bytes = TextCodec.GetDefaultBytes("8BIM");
+                    stream.WriteBytes(bytes);
+                    bytes = TextCodec.GetDefaultBytes("Lr16");
+                    stream.WriteBytes(bytes);
                     long layersStart = stream.Position;
                     layerInfoLength = 0L;
                     WriteLength(stream, header.a, (ulong)layerInfoLength);
@@ -935,11 +936,11 @@ namespace ImageFormats
                     ImGearColorSpace pageColorSpace = page.DIB.ColorSpace;
                     if (pageColorSpace.AlphaChannelCount > 0 && page.DIB.ColorSpace.ContainsAlpha)
                     {
-                        stream.__nef2d127de37b942baad06145((ushort)~(layerCount - 1));
+                        stream.WriteUInt16((ushort)~(layerCount - 1));
                     }
                     else
                     {
-                        stream.b(layerCount);
+                        stream.WriteInt16(layerCount);
                     }
                     long[] recordPositions = new long[layerCount];
                     for (int layerIndex = 0; layerIndex < layerCount; layerIndex++)
@@ -953,12 +954,12 @@ namespace ImageFormats
                                 ImGearDIB dib = imageLayer.Image.DIB;
                                 recordPositions[layerIndex] = stream.Position;
                                 ImGearRectangle bounds = new ImGearRectangle(imageLayer.Location.X, imageLayer.Location.Y, dib.Width, dib.Height);
-                                stream.be(bounds.Top);
-                                stream.be(bounds.Left);
-                                stream.be(bounds.Bottom + 1);
-                                stream.be(bounds.Right + 1);
+                                stream.WriteInt32(bounds.Top);
+                                stream.WriteInt32(bounds.Left);
+                                stream.WriteInt32(bounds.Bottom + 1);
+                                stream.WriteInt32(bounds.Right + 1);
                                 short channelCount = (short)dib.ChannelCount;
-                                stream.b(channelCount);
+                                stream.WriteInt16(channelCount);
                                 short[] channelIds = new short[dib.ChannelCount];
                                 int channel;
                                 for (channel = 0; channel < dib.ColorSpace.ColorChannelCount; channel++)
@@ -978,106 +979,106 @@ namespace ImageFormats
                                 }
                                 for (channel = 0; channel < dib.ChannelCount; channel++)
                                 {
-                                    stream.b(channelIds[channel]);
+                                    stream.WriteInt16(channelIds[channel]);
                                     WriteLength(stream, header.a, 0ul);
                                 }
-                                bytes = AsciiConverter.c("8BIM");
-                                stream.d(bytes);
-                                bytes = AsciiConverter.c("norm");
-                                stream.d(bytes);
-                                stream.c((byte)imageLayer.Opacity);
-                                stream.c((byte)0);
+                                bytes = TextCodec.GetDefaultBytes("8BIM");
+                                stream.WriteBytes(bytes);
+                                bytes = TextCodec.GetDefaultBytes("norm");
+                                stream.WriteBytes(bytes);
+                                stream.WriteByteValue((byte)imageLayer.Opacity);
+                                stream.WriteByteValue((byte)0);
                                 byte flags = 0;
                                 if (!imageLayer.Visible)
                                 {
                                     flags |= 2;
                                 }
-                                stream.c(flags);
-                                stream.c((byte)0);
+                                stream.WriteByteValue(flags);
+                                stream.WriteByteValue((byte)0);
                                 long extraPosition = stream.Position;
                                 int extraLength = 0;
-                                stream.be(extraLength);
+                                stream.WriteInt32(extraLength);
                                 int layerMaskLength = 0;
-                                stream.be(layerMaskLength);
+                                stream.WriteInt32(layerMaskLength);
                                 int blendingLength = 0;
-                                stream.be(blendingLength);
-                                bytes = AsciiConverter.c(imageLayer.Name);
+                                stream.WriteInt32(blendingLength);
+                                bytes = TextCodec.GetDefaultBytes(imageLayer.Name);
                                 int nameLength = bytes.Length;
                                 int paddedLength = 1 + Math.Max(nameLength, 1);
                                 paddedLength = (paddedLength + 3) / 4 * 4;
-                                stream.c((byte)nameLength);
-                                stream.d(bytes);
+                                stream.WriteByteValue((byte)nameLength);
+                                stream.WriteBytes(bytes);
                                 paddedLength--;
                                 while (paddedLength-- > bytes.Length)
                                 {
-                                    stream.c((byte)0);
+                                    stream.WriteByteValue((byte)0);
                                 }
                                 if (imageLayer.Name != null)
                                 {
                                     string name = imageLayer.Name;
-                                    stream.d(__ne7f6c011776e8db7cd330b54.b.b);
-                                    stream.d(AsciiConverter.c("luni"));
+                                    stream.WriteBytes(ImageResourceCodec.PhotoshopConstants.ResourceSignatureBytes);
+                                    stream.WriteBytes(TextCodec.GetDefaultBytes("luni"));
                                     int unicodeLength = 4 + 2 * name.Length;
                                     WriteLength(stream, header.a, (ulong)unicodeLength);
                                     unicodeLength = name.Length;
-                                    stream.be(unicodeLength);
-                                    stream.Write(AsciiConverter.a(name, stream.a()), 0, name.Length * 2);
+                                    stream.WriteInt32(unicodeLength);
+                                    stream.Write(TextCodec.GetUnicodeBytes(name, stream.ByteOrder), 0, name.Length * 2);
                                 }
                                 endPosition = stream.Position;
                                 extraLength = (int)(endPosition - extraPosition - 4L);
                                 stream.Position = extraPosition;
-                                stream.be(extraLength);
+                                stream.WriteInt32(extraLength);
                                 stream.Position = endPosition;
                             }
                             else
                             {
                                 recordPositions[layerIndex] = stream.Position;
-                                stream.be(0);
-                                stream.be(0);
-                                stream.be(0);
-                                stream.be(0);
+                                stream.WriteInt32(0);
+                                stream.WriteInt32(0);
+                                stream.WriteInt32(0);
+                                stream.WriteInt32(0);
                                 short channelCount = (short)header.a.wChannels;
-                                stream.b(channelCount);
+                                stream.WriteInt16(channelCount);
                                 for (int channel = 0; channel < channelCount; channel++)
                                 {
-                                    stream.b((short)0);
+                                    stream.WriteInt16((short)0);
                                     WriteLength(stream, header.a, 2ul);
                                 }
-                                bytes = AsciiConverter.c("8BIM");
-                                stream.d(bytes);
-                                bytes = AsciiConverter.c("norm");
-                                stream.d(bytes);
-                                stream.c((byte)0);
-                                stream.c((byte)0);
+                                bytes = TextCodec.GetDefaultBytes("8BIM");
+                                stream.WriteBytes(bytes);
+                                bytes = TextCodec.GetDefaultBytes("norm");
+                                stream.WriteBytes(bytes);
+                                stream.WriteByteValue((byte)0);
+                                stream.WriteByteValue((byte)0);
                                 byte flags = 0;
                                 if (!layer.Visible)
                                 {
                                     flags |= 2;
                                 }
-                                stream.c(flags);
-                                stream.c((byte)0);
+                                stream.WriteByteValue(flags);
+                                stream.WriteByteValue((byte)0);
                                 long extraPosition = stream.Position;
                                 int extraLength = 0;
-                                stream.be(extraLength);
+                                stream.WriteInt32(extraLength);
                                 int layerMaskLength = 0;
-                                stream.be(layerMaskLength);
+                                stream.WriteInt32(layerMaskLength);
                                 int blendingLength = 0;
-                                stream.be(blendingLength);
-                                bytes = AsciiConverter.c(layer.Name);
+                                stream.WriteInt32(blendingLength);
+                                bytes = TextCodec.GetDefaultBytes(layer.Name);
                                 int nameLength = bytes.Length;
                                 int paddedLength = 1 + Math.Max(nameLength, 1);
                                 paddedLength = (paddedLength + 3) / 4 * 4;
-                                stream.c((byte)nameLength);
-                                stream.d(bytes);
+                                stream.WriteByteValue((byte)nameLength);
+                                stream.WriteBytes(bytes);
                                 paddedLength--;
                                 while (paddedLength-- > bytes.Length)
                                 {
-                                    stream.c((byte)0);
+                                    stream.WriteByteValue((byte)0);
                                 }
                                 endPosition = stream.Position;
                                 extraLength = (int)(endPosition - extraPosition - 4L);
                                 stream.Position = extraPosition;
-                                stream.be(extraLength);
+                                stream.WriteInt32(extraLength);
                                 stream.Position = endPosition;
                             }
                         }
@@ -1089,7 +1090,7 @@ namespace ImageFormats
                         if (layer != null && layer is ImGearImageLayer)
                         {
                             ImGearImageLayer imageLayer = (ImGearImageLayer)layeredPage.Layers[layerIndex];
-                            ConversionResult layerParams = base.a((ImGearRasterPage)imageLayer.Image, formatOptions, compression, saveOptions);
+                            ConversionResult layerParams = base.GetSavingParams((ImGearRasterPage)imageLayer.Image, formatOptions, compression, saveOptions);
                             options.kh = PSD_Compressions.DEFLATE_PRED;
                             long[] channelLengths = a((ImGearRasterPage)imageLayer.Image, stream, options, layerParams);
                             endPosition = stream.Position;
@@ -1106,7 +1107,7 @@ namespace ImageFormats
                             short channelCount = (short)header.a.wChannels;
                             for (int channel = 0; channel < channelCount; channel++)
                             {
-                                stream.b((short)0);
+                                stream.WriteInt16((short)0);
                             }
                         }
                     }
@@ -1114,7 +1115,7 @@ namespace ImageFormats
                     layerInfoLength = stream.Position - layersStart - LengthFieldSize(header.a);
                     if ((layerInfoLength & 3L) != 0L)
                     {
-                        stream.d(new byte[4L - (layerInfoLength & 3L)]);
+                        stream.WriteBytes(new byte[4L - (layerInfoLength & 3L)]);
                     }
                     endPosition = stream.Position;
                     stream.Position = layersStart;
@@ -1123,7 +1124,7 @@ namespace ImageFormats
                     sectionLength = stream.Position - sectionStart - LengthFieldSize(header.a);
                     if ((sectionLength & 3L) != 0L)
                     {
-                        stream.d(new byte[4L - (sectionLength & 3L)]);
+                        stream.WriteBytes(new byte[4L - (sectionLength & 3L)]);
                     }
                     endPosition = stream.Position;
                     stream.Position = sectionStart;
@@ -1144,11 +1145,11 @@ namespace ImageFormats
             ImGearMetadataTree source = null;
             if (metadata.Format == ImGearMetadataFormats.PSD)
             {
-                source = metadata.Children.LookUp(ImGearPSDTagIDs.IMAGE_RESOURCES) as ImGearMetadataTree;
+                source = metadata.Children.LookUp(ImGearPSDTagIDs.PHOTOSHOP_RESOURCES) as ImGearMetadataTree;
             }
             else if (metadata.Format == ImGearMetadataFormats.TIF)
             {
-                source = metadata.Children.LookUp(ImGearTIFTagIDs.PHOTOSHOP) as ImGearMetadataTree;
+                source = metadata.Children.LookUp(ImGearTIFTagIDs.PHOTOSHOP_RESOURCES) as ImGearMetadataTree;
             }
             else if (metadata.Format == ImGearMetadataFormats.JPG)
             {
@@ -1164,7 +1165,7 @@ namespace ImageFormats
             }
             if (page.Metadata != null)
             {
-                ImGearMetadataTree xmp = __nd4735e3a265e16eee03f5971.b(page.Metadata);
+                ImGearMetadataTree xmp = XmpCodec.FindXmpTree(page.Metadata);
                 if (xmp != null)
                 {
                     ImGearMetadataTree oldXmp = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.XMP);
@@ -1173,8 +1174,8 @@ namespace ImageFormats
                         resources.Children.Remove(oldXmp);
                     }
                     ImGearMetadataTree xmpCopy = xmp.Clone() as ImGearMetadataTree;
-                    __nd4735e3a265e16eee03f5971.a(xmpCopy, ImGearFormats.PSD);
-                    byte[] xmpData = __nd4735e3a265e16eee03f5971.c(xmpCopy);
+                    XmpCodec.SetFormatMimeType(xmpCopy, ImGearFormats.PSD);
+                    byte[] xmpData = XmpCodec.SerializeXmp(xmpCopy);
                     if (xmpData != null)
                     {
                         ImGearMetadataTree xmpTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 1060, (string)null);
@@ -1184,14 +1185,14 @@ namespace ImageFormats
                     }
                 }
             }
-            __ne7f6c011776e8db7cd330b54.a(resources, page.DIB.ImageResolution);
+            ImageResourceCodec.UpdateResolutionMetadata(resources, page.DIB.ImageResolution);
             if (page.ColorProfile != null)
             {
-                ImGearMetadataTree profileTree = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.ICC_PROFILE);
+                ImGearMetadataTree profileTree = (ImGearMetadataTree)resources.Children.LookUp(ImGearPHOTOSHOPTagIDs.ICCProfile);
                 if (profileTree != null)
                 {
                     resources.Children.Remove(profileTree);
-                    profileTree.b(source);
+                    profileTree.SetParent(source);
                 }
                 profileTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 1039, "ICC Profile");
                 resources.Children.Add(profileTree);
@@ -1202,10 +1203,10 @@ namespace ImageFormats
                 if (displayTree != null)
                 {
                     resources.Children.Remove(displayTree);
-                    displayTree.b(source);
+                    displayTree.SetParent(source);
                 }
                 displayTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 1007, "DisplayInfo");
-                byte[] displayData = u.c.CreatePhotoshopExtraChannelsInfo(page.DIB.ExtraChannelInfo, page.DIB.ColorSpace.ContainsAlpha);
+                byte[] displayData = TiffCodec.TiffHeader.CreatePhotoshopExtraChannelsInfo(page.DIB.ExtraChannelInfo, page.DIB.ColorSpace.ContainsAlpha);
                 displayTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2, displayData.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
                 displayTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 4, displayData, ImGearNativeDataTypes.RAW_DATA, false));
                 resources.Children.Add(displayTree);
@@ -1216,16 +1217,16 @@ namespace ImageFormats
                 if (namesTree != null)
                 {
                     resources.Children.Remove(namesTree);
-                    namesTree.b(source);
+                    namesTree.SetParent(source);
                 }
                 namesTree = new ImGearMetadataTree(ImGearMetadataFormats.PSD, 1006, "AlphaNames");
-                string[] names = u.c.CreatePhotoshopExtraChannelsNamesFromDib(page.DIB.ExtraChannelInfo, page.DIB.ColorSpace.IsPremultiplied);
-                byte[] namesData = u.c.CreatePhotoshopExtraChannelsNamesTag(names);
+                string[] names = TiffCodec.TiffHeader.CreatePhotoshopExtraChannelsNamesFromDib(page.DIB.ExtraChannelInfo, page.DIB.ColorSpace.IsPremultiplied);
+                byte[] namesData = TiffCodec.TiffHeader.CreatePhotoshopExtraChannelsNamesTag(names);
                 namesTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 2, namesData.Length, ImGearNativeDataTypes.UINT16, false, "PhotoshopImageResourceSize"));
                 namesTree.Children.Add(new ImGearMetadataLeaf(ImGearMetadataFormats.PSD, 4, namesData, ImGearNativeDataTypes.RAW_DATA, false));
                 resources.Children.Add(namesTree);
             }
-            result = __ne7f6c011776e8db7cd330b54.b(resources);
+            result = ImageResourceCodec.SerializeResources(resources);
             return result;
         }
 
@@ -1252,17 +1253,17 @@ namespace ImageFormats
                     for (count = literalLength; count > 0; count -= 127)
                     {
                         byte chunk = (byte)(count > 127 ? 127 : count);
-                        stream.c((byte)(chunk - 1));
+                        stream.WriteByteValue((byte)(chunk - 1));
                         for (k = 0; k < chunk; k++)
                         {
-                            stream.c(data[position++]);
+                            stream.WriteByteValue(data[position++]);
                         }
                     }
                     for (count = runEnd - literalLength; count > 0; count -= 127)
                     {
                         byte chunk = (byte)(count > 127 ? 127 : count);
-                        stream.c((byte)~(chunk - 2));
-                        stream.c(data[position]);
+                        stream.WriteByteValue((byte)~(chunk - 2));
+                        stream.WriteByteValue(data[position]);
                         position += chunk;
                     }
                     remaining -= runEnd;
@@ -1272,10 +1273,10 @@ namespace ImageFormats
             for (; literalLength > 0; literalLength -= 127)
             {
                 byte chunk = (byte)(literalLength > 127 ? 127 : literalLength);
-                stream.c((byte)(chunk - 1));
+                stream.WriteByteValue((byte)(chunk - 1));
                 for (k = 0; k < chunk; k++)
                 {
-                    stream.c(data[position++]);
+                    stream.WriteByteValue(data[position++]);
                 }
             }
         }
@@ -1330,7 +1331,7 @@ namespace ImageFormats
                         ImGearRasterProcessing.RemoveChannel(layerImage, extraIndex);
                     }
                     ImGearLayeredPage layeredPage = new ImGearLayeredPage(page.DIB.Width, page.DIB.Height, page.DIB.ColorSpace, page.DIB.ChannelDepths, false);
-                    ((ImGearPage)layeredPage).a(page.DIB);
+                    ((ImGearPage)layeredPage).InternalDIB = page.DIB;
                     layeredPage.Metadata.Child = target.Metadata.Child.Clone();
                     layeredPage.Layers.Add(layer);
                     target = layeredPage;
@@ -1341,7 +1342,7 @@ namespace ImageFormats
             {
                 compression = ImGearCompressions.NONE;
             }
-            ConversionResult savingParams = base.a(target, formatOptions, compression, saveOptions);
+            ConversionResult savingParams = base.GetSavingParams(target, formatOptions, compression, saveOptions);
             try
             {
                 if (savingParams == null)
@@ -1382,7 +1383,7 @@ namespace ImageFormats
             bool matches = false;
             if (prefix != null && data != null)
             {
-                byte[] prefixBytes = AsciiConverter.c(prefix);
+                byte[] prefixBytes = TextCodec.GetDefaultBytes(prefix);
                 return MatchesPrefix(prefixBytes, data);
             }
             return matches;
@@ -1393,20 +1394,20 @@ namespace ImageFormats
             byte nameLength;
             bool result = false;
             int start = (int)stream.Position;
-            resource.Signature = stream.c(4);
-            if (!MatchesPrefix(__ne7f6c011776e8db7cd330b54.b.b, resource.Signature))
+            resource.Signature = stream.ReadBytes(4);
+            if (!MatchesPrefix(ImageResourceCodec.PhotoshopConstants.ResourceSignatureBytes, resource.Signature))
             {
                 return false;
             }
-            resource.wID = (ushort)stream.a();
+            resource.wID = (ushort)stream.ReadInt16();
             nameLength = stream.ReadByte();
             if (nameLength % 2 == 0)
             {
                 nameLength++;
             }
             resource.dwNameLen = nameLength + 1u;
-            resource.aName = stream.c((int)nameLength);
-            resource.dwDataLen = (uint)stream.b9();
+            resource.aName = stream.ReadBytes((int)nameLength);
+            resource.dwDataLen = (uint)stream.ReadInt32();
             if (resource.dwDataLen % 2u != 0u)
             {
                 resource.dwDataLen = resource.dwDataLen + 1u;
@@ -1428,57 +1429,57 @@ namespace ImageFormats
 
         private static void ReadLayerRecord(EndianStream stream, PsdImageHeader header, LayerRecord layer)
         {
-            layer.a = (uint)stream.b9();
-            layer.b = (uint)stream.b9();
-            layer.c = (uint)stream.b9();
-            layer.d = (uint)stream.b9();
-            layer.jf = (ushort)stream.a();
+            layer.a = (uint)stream.ReadInt32();
+            layer.b = (uint)stream.ReadInt32();
+            layer.c = (uint)stream.ReadInt32();
+            layer.d = (uint)stream.ReadInt32();
+            layer.jf = (ushort)stream.ReadInt16();
             layer.jg = new ChannelInfo[layer.jf];
             int index;
             for (index = 0; index < layer.jf; index++)
             {
                 layer.jg[index] = new ChannelInfo();
-                layer.jg[index].a = (ushort)stream.a();
+                layer.jg[index].a = (ushort)stream.ReadInt16();
                 layer.jg[index].ix = (ulong)ReadLength(stream, header.a);
             }
-            layer.jh = stream.c(4);
-            layer.ji = stream.c(4);
+            layer.jh = stream.ReadBytes(4);
+            layer.ji = stream.ReadBytes(4);
             layer.jj = stream.ReadByte();
             layer.jk = stream.ReadByte();
             layer.jl = stream.ReadByte();
             layer.jm = stream.ReadByte();
-            layer.e = (uint)stream.b9();
+            layer.e = (uint)stream.ReadInt32();
             int extraStart = (int)stream.Position;
             int count;
-            layer.jn.a = (uint)stream.b9();
+            layer.jn.a = (uint)stream.ReadInt32();
             if (layer.jn.a > 0u)
             {
-                layer.jn.b = (uint)stream.b9();
-                layer.jn.c = (uint)stream.b9();
-                layer.jn.d = (uint)stream.b9();
-                layer.jn.e = (uint)stream.b9();
+                layer.jn.b = (uint)stream.ReadInt32();
+                layer.jn.c = (uint)stream.ReadInt32();
+                layer.jn.d = (uint)stream.ReadInt32();
+                layer.jn.e = (uint)stream.ReadInt32();
                 layer.jn.iq = stream.ReadByte();
                 layer.jn.ir = stream.ReadByte();
                 if (layer.jn.a == 20u)
                 {
-                    layer.jn.it = (ushort)stream.a();
+                    layer.jn.it = (ushort)stream.ReadInt16();
                 }
                 else
                 {
                     layer.jn.iu = true;
                     layer.jn.iv = stream.ReadByte();
                     layer.jn.iw = stream.ReadByte();
-                    layer.jn.b = (uint)stream.b9();
-                    layer.jn.c = (uint)stream.b9();
-                    layer.jn.d = (uint)stream.b9();
-                    layer.jn.e = (uint)stream.b9();
+                    layer.jn.b = (uint)stream.ReadInt32();
+                    layer.jn.c = (uint)stream.ReadInt32();
+                    layer.jn.d = (uint)stream.ReadInt32();
+                    layer.jn.e = (uint)stream.ReadInt32();
                 }
             }
-            layer.jo.dwLength = (uint)stream.b9();
+            layer.jo.dwLength = (uint)stream.ReadInt32();
             if (layer.jo.dwLength > 0u)
             {
-                layer.jo.dwCompSrc = (uint)stream.b9();
-                layer.jo.dwCompDist = (uint)stream.b9();
+                layer.jo.dwCompSrc = (uint)stream.ReadInt32();
+                layer.jo.dwCompDist = (uint)stream.ReadInt32();
                 if (layer.jo.dwLength > 8u)
                 {
                     count = (int)((layer.jo.dwLength - 8u) / 8u);
@@ -1490,15 +1491,15 @@ namespace ImageFormats
                     for (index = 0; index < count; index++)
                     {
                         layer.jo.lpRanges[index] = new DataRange();
-                        layer.jo.lpRanges[index].a = (uint)stream.b9();
-                        layer.jo.lpRanges[index].b = (uint)stream.b9();
+                        layer.jo.lpRanges[index].a = (uint)stream.ReadInt32();
+                        layer.jo.lpRanges[index].b = (uint)stream.ReadInt32();
                     }
                 }
             }
             byte nameLength = stream.ReadByte();
             if (nameLength != 0)
             {
-                layer.jp = stream.c((int)nameLength);
+                layer.jp = stream.ReadBytes((int)nameLength);
             }
             int used = (nameLength + 1) % 4;
             count = (4 - used) % 4;
@@ -1512,15 +1513,15 @@ namespace ImageFormats
                 {
                     ResourceBlock block = new ResourceBlock();
                     block.ReadWithOffset(stream, header.a);
-                    string key = AsciiConverter.b(block.jb);
+                    string key = TextCodec.GetString(block.jb);
                     if (key == "luni" && block.jc > 0u && block.jd != null && block.jd.Length >= 4)
                     {
-                        int length = UInt32Writer.a(block.jd, 0, stream.a());
+                        int length = ByteConverter.ReadInt32(block.jd, 0, stream.ByteOrder);
                         length = Math.Max(0, Math.Min(length, (block.jd.Length - 4) / 2));
                         char[] chars = new char[length];
                         for (int i = 0; i < length; i++)
                         {
-                            chars[i] = (char)UInt32Writer.a(block.jd, 4 + i * 2, stream.a());
+                            chars[i] = (char)ByteConverter.ReadInt16(block.jd, 4 + i * 2, stream.ByteOrder);
                         }
                         layer.jq = new string(chars);
                     }
@@ -1568,12 +1569,12 @@ namespace ImageFormats
                 }
                 if (!stream.CheckLength(stream.Position + needed))
                 {
-                    ByteArrayUtil.a(channel.lpBuffer, available, needed, (byte)0);
-                    ImGearWarning.a(ImGearErrorCodes.CANT_READ_PIXELS, "PSD file pixel data read failed.");
+                    ArrayResizer.a(channel.lpBuffer, available, needed, (byte)0);
+                    ImGearWarning.Warning(ImGearErrorCodes.CANT_READ_PIXELS, "PSD file pixel data read failed.");
                 }
                 else
                 {
-                    byte[] chunk = stream.c(needed);
+                    byte[] chunk = stream.ReadBytes(needed);
                     Array.Copy(chunk, 0, channel.lpBuffer, available, needed);
                 }
                 channel.lFilePos = channel.lFilePos + needed;
@@ -1627,17 +1628,17 @@ namespace ImageFormats
             }
             else if (channel.wCompression > 1)
             {
-                if (channel.stateDeflate == null)
+                if (channel.stateDeflate.iob == null)
                 {
-                    channel.stateDeflate = new t.g();
+                    channel.stateDeflate = new DeflateCodec.DeflateState();
                     channel.stateDeflate.Empty();
-                    channel.stateDeflate.nMode = t.DFL_MODE_COMPR.UNDEFINED;
+                    channel.stateDeflate.nMode = DeflateCodec.DFL_MODE_COMPR.DFL_MODE_UNCOMPRESSED;
                 }
                 stream.Position = channel.lFilePos;
-                IGByteOrder savedOrder = stream.a();
-                stream.a(IGByteOrder.LITTLE_ENDIAN);
+                IGByteOrder savedOrder = stream.ByteOrder;
+                stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
                 InflateInto(stream, ref channel.stateDeflate, ref channel.lpImageBuff, lineBytes);
-                stream.a(savedOrder);
+                stream.ByteOrder = savedOrder;
                 channel.lSize = channel.lSize - (int)(stream.Position - channel.lFilePos);
                 channel.lFilePos = (int)stream.Position;
                 if (channel.wCompression == 3)
@@ -1655,7 +1656,7 @@ namespace ImageFormats
                         short[] samples = new short[channel.lpImageBuff.Length / bytesPerSample];
                         for (i = 0; i < samples.Length; i++)
                         {
-                            samples[i] = UInt32Writer.a(channel.lpImageBuff, i * bytesPerSample, stream.a());
+                            samples[i] = ByteConverter.ReadInt16(channel.lpImageBuff, i * bytesPerSample, stream.ByteOrder);
                         }
                         for (i = 1; i < samples.Length; i++)
                         {
@@ -1663,19 +1664,19 @@ namespace ImageFormats
                         }
                         for (i = 0; i < samples.Length; i++)
                         {
-                            UInt32Writer.a(samples[i], channel.lpImageBuff, i * bytesPerSample, stream.a());
+                            ByteConverter.WriteInt16(samples[i], channel.lpImageBuff, i * bytesPerSample, stream.ByteOrder);
                         }
                     }
                 }
             }
         }
 
-        internal static int InflateInto(EndianStream stream, ref t.g state, ref byte[] buffer, int length)
+        internal static int InflateInto(EndianStream stream, ref DeflateCodec.DeflateState state, ref byte[] buffer, int length)
         {
             long available = 0L;
             int offset;
             int errors = 0;
-            if (state.nMode != t.DFL_MODE_COMPR.DECOMPRESS)
+            if (state.nMode != DeflateCodec.DFL_MODE_COMPR.DFL_MODE_UNCOMPRESS)
             {
                 errors += ReadZlibHeader(stream, ref state);
                 if (errors != 0)
@@ -1683,7 +1684,7 @@ namespace ImageFormats
                     return errors;
                 }
             }
-            errors += t.a(ref state, (long)length, ref available);
+            errors += DeflateCodec.a(ref state, (long)length, ref available);
             if (errors != 0)
             {
                 return errors;
@@ -1693,9 +1694,9 @@ namespace ImageFormats
                 offset = 0;
                 while (offset + available < length)
                 {
-                    errors += t.a(ref state, buffer, (long)offset, available);
+                    errors += DeflateCodec.a(ref state, buffer, (long)offset, available);
                     offset += (int)available;
-                    if (state.nMode != t.DFL_MODE_COMPR.DECOMPRESS)
+                    if (state.nMode != DeflateCodec.DFL_MODE_COMPR.DFL_MODE_UNCOMPRESS)
                     {
                         errors += ReadZlibHeader(stream, ref state);
                         if (errors != 0)
@@ -1703,29 +1704,29 @@ namespace ImageFormats
                             return errors;
                         }
                     }
-                    errors += t.a(ref state, (long)length, ref available);
+                    errors += DeflateCodec.a(ref state, (long)length, ref available);
                 }
-                errors += t.a(ref state, buffer, (long)offset, (long)(length - offset));
+                errors += DeflateCodec.a(ref state, buffer, (long)offset, (long)(length - offset));
             }
             else
             {
-                errors += t.a(ref state, buffer, 0L, (long)length);
+                errors += DeflateCodec.a(ref state, buffer, 0L, (long)length);
             }
             return errors;
         }
 
-        private static int ReadDeflateData(ref t.g state, byte[] buffer, int offset, long count)
+        private static int ReadDeflateData(ref DeflateCodec.DeflateState state, byte[] buffer, int offset, long count)
         {
             int length = (int)Math.Min(count, state.iob.Length - state.iob.Position);
             state.iob.Read(buffer, offset, length);
             return length;
         }
 
-        private static int ReadZlibHeader(EndianStream stream, ref t.g state)
+        private static int ReadZlibHeader(EndianStream stream, ref DeflateCodec.DeflateState state)
         {
             byte method = 0;
             byte flags = 0;
-            t.DFL_WND_SIZE windowSize = default(t.DFL_WND_SIZE);
+            DeflateCodec.DFL_WND_SIZE windowSize = default(DeflateCodec.DFL_WND_SIZE);
             int errors = 0;
             method = stream.ReadByte();
             flags = stream.ReadByte();
@@ -1745,15 +1746,15 @@ namespace ImageFormats
                     {
                         errors++;
                     }
-                    windowSize = (t.DFL_WND_SIZE)(short)((method >> 4) + 8);
+                    windowSize = (DeflateCodec.DFL_WND_SIZE)(short)((method >> 4) + 8);
                 }
             }
             if (errors == 0)
             {
                 state.Empty();
                 state.dwChunkBufSize = 32768L;
-                state.pfnDflDataRead = new t.c(ReadDeflateData);
-                errors += t.a(ref state, stream, t.DFL_MODE_COMPR.DECOMPRESS, 0, windowSize, 16384, 0);
+                state.pfnDflDataRead = new DeflateCodec.bq(ReadDeflateData);
+                errors += DeflateCodec.a(ref state, stream, DeflateCodec.DFL_MODE_COMPR.DFL_MODE_UNCOMPRESS, 0, windowSize, 16384, 0);
                 state.bIsEOD = false;
             }
             return errors;
@@ -1819,7 +1820,7 @@ namespace ImageFormats
                         }
                         else if (record.jp != null)
                         {
-                            layer.Name = AsciiConverter.b(record.jp);
+                            layer.Name = TextCodec.GetString(record.jp);
                         }
                         layer.Visible = (record.jl & 2) == 0;
                         layeredPage.Layers.Add(layer);
@@ -1904,9 +1905,9 @@ namespace ImageFormats
             CH_CHANNEL[] channels = null;
             LayerRecord record = null;
             bool hasAlpha = false;
-            if (dib is BilevelDib)
+            if (dib is RunLengthDib)
             {
-                bitLine = BitLineConverter.b(dib.Width);
+                bitLine = PixelStorage.b(dib.Width);
             }
             int bytesPerSample = 1;
             ImGearColorSpace colorSpace = dib.ColorSpace;
@@ -2064,8 +2065,8 @@ namespace ImageFormats
                 }
                 if (bitLine != null)
                 {
-                    BitLineConverter.a(channels[0].lpImageBuff, 0, bitLine, width);
-                    ((BilevelDib)dib).a[row] = BitLineConverter.b(bitLine);
+                    PixelStorage.a(channels[0].lpImageBuff, 0, bitLine, width);
+                    ((RunLengthDib)dib).RowRuns[row] = PixelStorage.CompactRow(bitLine);
                 }
                 else
                 {
@@ -2090,7 +2091,7 @@ namespace ImageFormats
                                     short[] content = (short[])raster.Content;
                                     for (y = 0; y < channelCount; y++)
                                     {
-                                        short value = UInt32Writer.a(channels[channelMap[y]].lpImageBuff, x * bytesPerSample, stream.a());
+                                        short value = ByteConverter.ReadInt16(channels[channelMap[y]].lpImageBuff, x * bytesPerSample, stream.ByteOrder);
                                         content[pixel + y] = channelMap[y] != -1 ? value : (short)0;
                                     }
                                 }
@@ -2104,7 +2105,7 @@ namespace ImageFormats
                                 short[] content = (short[])raster.Content;
                                 for (x = 0; x < width; x++)
                                 {
-                                    content[raster.Offset + x] = UInt32Writer.a(channels[0].lpImageBuff, x * bytesPerSample, IGByteOrder.BIG_ENDIAN);
+                                    content[raster.Offset + x] = ByteConverter.ReadInt16(channels[0].lpImageBuff, x * bytesPerSample, IGByteOrder.BIG_ENDIAN);
                                 }
                             }
                             break;
@@ -2135,7 +2136,7 @@ namespace ImageFormats
                                     {
                                         if (channelMap[y] != -1)
                                         {
-                                            value = (ushort)UInt32Writer.a(channels[channelMap[y]].lpImageBuff, x * bytesPerSample, stream.a());
+                                            value = (ushort)ByteConverter.ReadInt16(channels[channelMap[y]].lpImageBuff, x * bytesPerSample, stream.ByteOrder);
                                         }
                                         content[pixel + y] = (short)(65535 - value);
                                     }
@@ -2163,9 +2164,9 @@ namespace ImageFormats
                                 }
                                 else
                                 {
-                                    ushort lightnessValue = (ushort)UInt32Writer.a(channels[channelMap[0]].lpImageBuff, x * bytesPerSample, stream.a());
-                                    ushort greenRedValue = (ushort)UInt32Writer.a(channels[channelMap[1]].lpImageBuff, x * bytesPerSample, stream.a());
-                                    ushort blueYellowValue = (ushort)UInt32Writer.a(channels[channelMap[2]].lpImageBuff, x * bytesPerSample, stream.a());
+                                    ushort lightnessValue = (ushort)ByteConverter.ReadInt16(channels[channelMap[0]].lpImageBuff, x * bytesPerSample, stream.ByteOrder);
+                                    ushort greenRedValue = (ushort)ByteConverter.ReadInt16(channels[channelMap[1]].lpImageBuff, x * bytesPerSample, stream.ByteOrder);
+                                    ushort blueYellowValue = (ushort)ByteConverter.ReadInt16(channels[channelMap[2]].lpImageBuff, x * bytesPerSample, stream.ByteOrder);
                                     lightness = (float)(channelMap[0] != -1 ? (float)lightnessValue * 0.0015259 : 0d);
                                     greenRed = (float)(channelMap[1] != -1 ? (float)greenRedValue - 32768d : 0d);
                                     blueYellow = (float)(channelMap[2] != -1 ? (float)blueYellowValue - 32768d : 0d);
@@ -2245,7 +2246,7 @@ namespace ImageFormats
                                         value = 0;
                                         if (channelMap[y] != -1)
                                         {
-                                            value = UInt32Writer.a(channels[channelMap[y]].lpImageBuff, x * bytesPerSample, stream.a());
+                                            value = ByteConverter.ReadInt16(channels[channelMap[y]].lpImageBuff, x * bytesPerSample, stream.ByteOrder);
                                         }
                                         content[pixel + y] = value;
                                     }
@@ -2262,7 +2263,7 @@ namespace ImageFormats
                                 }
                                 else
                                 {
-                                    WritePixel16(header, raster, pixel, x, record, channels, channelMap, dib.ChannelCount, hasAlpha, alphaIndex, stream.a());
+                                    WritePixel16(header, raster, pixel, x, record, channels, channelMap, dib.ChannelCount, hasAlpha, alphaIndex, stream.ByteOrder);
                                 }
                             }
                             break;
@@ -2306,7 +2307,7 @@ namespace ImageFormats
                                     short[] content = (short[])raster.Content;
                                     for (y = firstExtra; y < channelCount; y++)
                                     {
-                                        sample = (ushort)UInt32Writer.a(channels[channelMap[y]].lpImageBuff, x * bytesPerSample, stream.a());
+                                        sample = (ushort)ByteConverter.ReadInt16(channels[channelMap[y]].lpImageBuff, x * bytesPerSample, stream.ByteOrder);
                                         int value;
                                         if (channelMap[y] == -1)
                                         {
@@ -2373,7 +2374,7 @@ namespace ImageFormats
                     int source = channelMap[channel];
                     if (source != -1)
                     {
-                        content[pixelOffset + channel] = UInt32Writer.a(channels[source].lpImageBuff, column * bytesPerSample, byteOrder);
+                        content[pixelOffset + channel] = ByteConverter.ReadInt16(channels[source].lpImageBuff, column * bytesPerSample, byteOrder);
                     }
                     else if (record.jg[channel].a == 65534)
                     {
@@ -2391,7 +2392,7 @@ namespace ImageFormats
                 int source = channelMap[channel];
                 if (source != -1)
                 {
-                    content[pixelOffset + channel] = UInt32Writer.a(channels[source].lpImageBuff, column * bytesPerSample, byteOrder);
+                    content[pixelOffset + channel] = ByteConverter.ReadInt16(channels[source].lpImageBuff, column * bytesPerSample, byteOrder);
                 }
                 else
                 {
@@ -2423,11 +2424,11 @@ namespace ImageFormats
             long length = 0L;
             if (fileHeader.wVersion == 2)
             {
-                length = stream.f();
+                length = stream.ReadInt64();
             }
             else
             {
-                length = stream.b9();
+                length = stream.ReadInt32();
             }
             return length;
         }
@@ -2437,11 +2438,11 @@ namespace ImageFormats
             int count = 0;
             if (fileHeader.wVersion == 2)
             {
-                count = stream.b9();
+                count = stream.ReadInt32();
             }
             else
             {
-                count = stream.a();
+                count = stream.ReadInt16();
             }
             return count;
         }
@@ -2450,22 +2451,22 @@ namespace ImageFormats
         {
             if (fileHeader.wVersion == 2)
             {
-                stream.c((long)length);
+                stream.WriteInt64((long)length);
                 return;
             }
             uint shortLength = (uint)length;
-            stream.be((int)shortLength);
+            stream.WriteInt32((int)shortLength);
         }
 
         private static void WriteRleCount(EndianStream stream, PSD_FILE_HDR fileHeader, uint count)
         {
             if (fileHeader.wVersion == 2)
             {
-                stream.be((int)count);
+                stream.WriteInt32((int)count);
                 return;
             }
             ushort shortCount = (ushort)count;
-            stream.b((short)shortCount);
+            stream.WriteInt16((short)shortCount);
         }
 
         internal partial class ChannelLayout
@@ -2526,9 +2527,9 @@ namespace ImageFormats
 
             protected void ReadHeaderFields(EndianStream stream, PSD_FILE_HDR fileHeader)
             {
-                ja = stream.c(4);
-                jb = stream.c(4);
-                string key = AsciiConverter.b(jb);
+                ja = stream.ReadBytes(4);
+                jb = stream.ReadBytes(4);
+                string key = TextCodec.GetString(jb);
                 switch (key)
                 {
                     case "luni":
@@ -2543,11 +2544,11 @@ namespace ImageFormats
                         iz = PsdCodec.LengthFieldSize(fileHeader);
                         break;
                     default:
-                        jc = (uint)stream.b9();
+                        jc = (uint)stream.ReadInt32();
                         iz = 4;
                         break;
                 }
-                if (!PsdCodec.MatchesPrefix(__ne7f6c011776e8db7cd330b54.b.b, ja) && !PsdCodec.MatchesPrefix(__ne7f6c011776e8db7cd330b54.b.c, ja))
+                if (!PsdCodec.MatchesPrefix(ImageResourceCodec.PhotoshopConstants.ResourceSignatureBytes, ja) && !PsdCodec.MatchesPrefix(ImageResourceCodec.PhotoshopConstants.Signature64Bytes, ja))
                 {
                     ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Can't read header.", (int)(stream.Position - 8L));
                 }
@@ -2561,7 +2562,7 @@ namespace ImageFormats
                     {
                         ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Can't read header.", (int)stream.Position);
                     }
-                    jd = stream.c((int)length);
+                    jd = stream.ReadBytes((int)length);
                 }
             }
 
@@ -2576,7 +2577,7 @@ namespace ImageFormats
                 string key = null;
                 if (jb != null)
                 {
-                    key = AsciiConverter.b(jb);
+                    key = TextCodec.GetString(jb);
                 }
                 return key;
             }
@@ -2621,14 +2622,14 @@ namespace ImageFormats
         {
             public void ReadFrom(EndianStream stream)
             {
-                aSignature = stream.c(4);
-                wVersion = (ushort)stream.a();
-                aReserved = stream.c(6);
-                wChannels = (ushort)stream.a();
-                dwRows = (uint)stream.b9();
-                dwColumns = (uint)stream.b9();
-                wDepth = (ushort)stream.a();
-                wMode = (ushort)stream.a();
+                aSignature = stream.ReadBytes(4);
+                wVersion = (ushort)stream.ReadInt16();
+                aReserved = stream.ReadBytes(6);
+                wChannels = (ushort)stream.ReadInt16();
+                dwRows = (uint)stream.ReadInt32();
+                dwColumns = (uint)stream.ReadInt32();
+                wDepth = (ushort)stream.ReadInt16();
+                wMode = (ushort)stream.ReadInt16();
             }
         }
 
@@ -2673,7 +2674,7 @@ namespace ImageFormats
 
         internal partial class PsdThumbnailHeader : BasicFormatInfo
         {
-            public PsdThumbnailHeader(__ne7f6c011776e8db7cd330b54.PSD_THUMBNAIL InPSDThumbnailHeader)
+            public PsdThumbnailHeader(ImageResourceCodec.PSD_THUMBNAIL InPSDThumbnailHeader)
             {
                 kk = InPSDThumbnailHeader;
             }
@@ -2695,11 +2696,11 @@ namespace ImageFormats
                 loadOptions.Format = ImGearFormats.JPG;
                 loadOptions.ThumbnailLoading = false;
                 IGDetectData detectData = new IGDetectData();
-                global::c.__n6b86b273ff34fce19d6b804e filter = (global::c.__n6b86b273ff34fce19d6b804e)ImGearFileFormats.Filters.Get(loadOptions.Format);
+                ImageFormatBase filter = (ImageFormatBase)ImGearFileFormats.Filters.Get(loadOptions.Format);
                 stream.Seek(kk.lOffset, IGSeekOrigin.BEGIN);
-                ImGearPage loaded = filter.ReadData(stream, 0, IGFormatCommands.READ, detectData, loadOptions);
-                ((ImGearPage)page).a(loaded.DIB);
-                loaded.a((ImGearDIB)null);
+                ImGearPage loaded = filter.ReadData(stream, 0, IGFormatCommands.READ_ALLDATA, detectData, loadOptions);
+                ((ImGearPage)page).InternalDIB = loaded.DIB;
+                loaded.InternalDIB = null;
             }
 
             public override ImGearCompressions CommonCompression
@@ -2713,7 +2714,7 @@ namespace ImageFormats
 
         private partial class PsdChannelWriter
         {
-            private static int WriteCallback(ref t.f state, int index, byte[] data, int offset, int count)
+            private static int WriteCallback(ref DeflateCodec.DeflateBuffer state, int index, byte[] data, int offset, int count)
             {
                 AT_PSD_WRITE_TRANSFER_DATA transfer = (AT_PSD_WRITE_TRANSFER_DATA)state.lpImgData;
                 PsdChannelWriter writer = transfer.Saver;
@@ -2729,23 +2730,23 @@ namespace ImageFormats
                 EndianStream output = stream;
                 int written = 0;
                 ushort zlibHeader = 0;
-                t.g deflate = new t.g();
-                t.a(ref deflate, output, t.DFL_MODE_COMPR.COMPRESS, 6, t.DFL_WND_SIZE.WND_32K, 16384, 5);
+                DeflateCodec.DeflateState deflate = new DeflateCodec.DeflateState();
+                DeflateCodec.a(ref deflate, output, DeflateCodec.DFL_MODE_COMPR.DFL_MODE_COMPRESS, 6, DeflateCodec.DFL_WND_SIZE.DFL_WND_32K, 16384, 5);
                 AT_PSD_WRITE_TRANSFER_DATA transfer = default(AT_PSD_WRITE_TRANSFER_DATA);
-                t.f buffer = new t.f();
+                DeflateCodec.DeflateBuffer buffer = new DeflateCodec.DeflateBuffer();
                 transfer.Initialize(stream, this, kt);
                 deflate.pIntPngMemBuf = buffer;
-                deflate._IOdwb_Init(kn, kl.Height, kl.Height, kl.Width, transfer, new t.b(WriteCallback), (byte[])null, 0);
+                deflate._IOdwb_Init(kn, kl.Height, kl.Height, kl.Width, transfer, new DeflateCodec.WriteCallback(WriteCallback), (byte[])null, 0);
                 dataStart = (int)deflate.iob.Position;
                 zlibHeader = 30912;
                 zlibHeader += (ushort)(31 - zlibHeader % 31);
                 deflate.IOb_byte_write((byte)(zlibHeader >> 8));
                 deflate.IOb_byte_write((byte)(zlibHeader & 255));
-                t.a(ref deflate, ko * kl.Height, ref written);
+                DeflateCodec.a(ref deflate, ko * kl.Height, ref written);
                 deflate.IOb_dword_write(deflate.pIntPngMemBuf.dwAdler);
-                t.a(ref deflate);
+                DeflateCodec.a(ref deflate);
                 transfer.Finish();
-                deflate.IOb_write_Custom_set((t.d)null, null);
+                deflate.IOb_write_Custom_set((DeflateCodec.br)null, null);
                 deflate.pIntPngMemBuf = null;
             }
 
@@ -2753,7 +2754,7 @@ namespace ImageFormats
             {
                 int dataStart = 0;
                 ks = channel;
-                kr = stream.a();
+                kr = stream.ByteOrder;
                 this.CompressChannel(stream, 0, ref dataStart);
                 return this.c;
             }

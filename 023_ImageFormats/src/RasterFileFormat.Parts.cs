@@ -46,12 +46,12 @@ namespace ImageFormats
 
 		private void EncodeG31d(EndianStream stream, ImGearRasterPage page, ConversionResult prepareParam)
 		{
-			ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 3 one-dimensional encoder (part 187, App.Core) is not built.");
+			ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 3 one-dimensional encoder that this writer calls is not in the files (187's encoder codes TIFF strips only).");
 		}
 
 		private void EncodeG32d(EndianStream stream, ImGearRasterPage page, ConversionResult prepareParam)
 		{
-			ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 3 two-dimensional encoder (part 187, App.Core) is not built.");
+			ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 3 two-dimensional encoder that this writer calls is not in the files (187's encoder codes TIFF strips only).");
 		}
 	}
 }

@@ -9,11 +9,13 @@ using Xunit;
 namespace ImageGear.Formats3.Tests
 {
     // 023's CALS codec: the header records give the page; the Group 4 pixels are decoded by part 187's
-    // CCITT decoder, which this build does not load, so reading stops there.
+    // CCITT decoder.
     public class CalsTests
     {
         // A CALS type 1 file (the public layout): 16 header records of 128 bytes (keyword, colon,
-        // value, padded with spaces), then the Group 4 data at 2048.
+        // value, padded with spaces), then the Group 4 data at 2048: 8 rows of 16 pixels, each with
+        // its left half black (the first row in horizontal mode, the others vertical, then the end
+        // of the data).
         private static byte[] CalsFile()
         {
             var file = new MemoryStream();
@@ -35,12 +37,12 @@ namespace ImageGear.Formats3.Tests
             record("notes: NONE");
             for (int i = 0; i < 5; i++)
                 record("");
-            file.Write(new byte[] { 0x00, 0x10, 0x01 }, 0, 3);
+            file.Write(new byte[] { 0x26, 0xA2, 0xFF, 0xFF, 0xFE, 0x00, 0x20, 0x02 }, 0, 8);
             return file.ToArray();
         }
 
         [Fact]
-        public void ACalsHeaderGivesThePageAndItsPixelsStopAtTheCcittDecoder()
+        public void ACalsHeaderGivesThePageAndItsPixelsAreDecoded()
         {
             IImGearFormat cal = Pages.Format("ImageFormats.CalCodec");
             Assert.Equal(ImGearFormats.CAL, cal.ID);
@@ -55,9 +57,12 @@ namespace ImageGear.Formats3.Tests
             var resolution = (ImGearResolution)fields.GetType().GetField("Res").GetValue(fields);
             Assert.Equal(200, resolution.XNumerator);
 
-            ImGearRasterPage page = Pages.Make(16, 8, ImGearColorSpaceIDs.Grayscale, new[] { 8 });
-            var stopped = Assert.Throws<ImGearException>(() => Pages.Read(cal, file, page));
-            Assert.Equal(ImGearErrorCodes.CANT_LOAD_LIBRARY, stopped.ErrorCode);
+            // The page CreatePage makes (1-bit, black is zero).
+            ImGearRasterPage page = Pages.Make(16, 8, ImGearColorSpaceIDs.Grayscale, new[] { 1 });
+            Pages.Read(cal, file, page);
+            var row = new byte[] { 0x00, 0xFF };
+            for (int y = 0; y < 8; y++)
+                Assert.Equal(row, new ArraySegment<byte>(Pages.Bits(page), y * 2, 2));
         }
     }
 }

@@ -18,9 +18,12 @@ namespace ImageGear.Formats3.Tests
 
         internal static ImGearRasterPage Make(int width, int height, ImGearColorSpaceIDs colorSpace, int[] depths)
         {
-            Type arrayDib = Core.GetType("App.Metadata.ArrayDIB");
-            var dib = (ImGearDIB)Activator.CreateInstance(arrayDib, Any, null,
-                new object[] { width, height, new ImGearColorSpace(colorSpace), depths, true }, null);
+            // One-bit layouts are held run-length coded, as the core's DIB factory makes them.
+            var dib = depths.Length == 1 && depths[0] == 1
+                ? (ImGearDIB)Activator.CreateInstance(Core.GetType("App.Metadata.RunLengthDib"), Any, null,
+                    new object[] { width, height, new ImGearColorSpace(colorSpace), true }, null)
+                : (ImGearDIB)Activator.CreateInstance(Core.GetType("App.Metadata.ArrayDIB"), Any, null,
+                    new object[] { width, height, new ImGearColorSpace(colorSpace), depths, true }, null);
             ConstructorInfo ctor = typeof(ImGearRasterPage).GetConstructor(Any, null,
                 new[] { typeof(ImGearDIB), typeof(ImGearROI), typeof(ImGearMetadataHead), typeof(IImGearOrientation),
                         typeof(IImGearDICOMDisplaySettings), typeof(ImGearColorProfile) }, null);
@@ -48,7 +51,7 @@ namespace ImageGear.Formats3.Tests
             return EndianStream.GetMethod("OpenBytes", Any).Invoke(null, new object[] { bytes });
         }
 
-        private static object Call(object target, string name, params object[] args)
+        internal static object Call(object target, string name, params object[] args)
         {
             try
             {
@@ -85,6 +88,17 @@ namespace ImageGear.Formats3.Tests
         internal static object Header(IImGearFormat format, byte[] bytes)
         {
             return Call(format, "DecodeHeader", Stream(bytes), 0, false, Call(format, "GetOptions"));
+        }
+
+        // The rows of a one-bit page, eight pixels a byte.
+        internal static byte[] Bits(ImGearRasterPage page)
+        {
+            MethodInfo unpack = Core.GetType("App.Metadata.PixelStorage").GetMethod("UnpackRow", Any);
+            int rowBytes = (page.DIB.Width + 7) / 8;
+            var bits = new byte[rowBytes * page.DIB.Height];
+            for (int y = 0; y < page.DIB.Height; y++)
+                unpack.Invoke(null, new object[] { page.DIB.GetRaster(y).Content, bits, y * rowBytes, page.DIB.Width });
+            return bits;
         }
 
         internal static byte[] Pixels(ImGearRasterPage page)

@@ -138,5 +138,11 @@ namespace ImageGear.Formats
         ExifPrivate = 1070,
         IPTCPreObjectData = 1071,
         XMP_TIFF = 1072,
+        // The parts of a PSD layer record in the metadata tree (part 023's PSD codec): new values,
+        // only their uniqueness matters.
+        PSD_RECTANGLE = 2400,
+        PSD_LAYER_RECORD = 2401,
+        PSD_LAYER_MASK = 2402,
+        PSD_ADDITIONAL_LAYER_INFO = 2403,
     }
 }

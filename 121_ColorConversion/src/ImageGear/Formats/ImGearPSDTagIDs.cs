@@ -9,7 +9,9 @@ public enum ImGearPSDTagIDs
 	// Named by 187 (new values, only uniqueness matters).
 	IGPSD_BasicMetadata = 2111,
 	IGPSD_ResourceBlock = 2112,
-	IGPSD_XMPMetadata = 2113
+	IGPSD_XMPMetadata = 2113,
+	// The additional layer information node, numbered as part 023's PSD codec writes it.
+	ADDITIONAL_LAYER_INFO = 2112
 }
 
 /// <summary>
@@ -42,5 +44,9 @@ public enum ImGearPHOTOSHOPTagIDs
 	// resources block and the "Photoshop 3.0" signature.
 	BIMBYTEARRAY = 5,
 	IMAGEMETADATA = 6,
-	PHOTOSHOP3 = 7
+	PHOTOSHOP3 = 7,
+	/// <summary>
+	/// Resource 1060, the XMP metadata.
+	/// </summary>
+	XMP = 1060
 }
