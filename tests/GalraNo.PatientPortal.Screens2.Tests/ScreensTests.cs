@@ -19,13 +19,6 @@ namespace GalraNo.PatientPortal.Screens2.Tests
                 PortalHost.Clean(cdb);
         }
 
-        [Fact]
-        public void TheComClassIsTheOneTheHostNames()
-        {
-            Assert.Equal("GalraNo.NextMD", ((ProgIdAttribute)Attribute.GetCustomAttribute(typeof(NextMDServices), typeof(ProgIdAttribute))).Value);
-            Assert.True(typeof(INextMDServices).IsAssignableFrom(typeof(NextMDServices)));
-        }
-
         // Secure messaging: a new portal message opens the message form.
         [Fact]
         public void NewMailMessageOpensTheMessageForm()

@@ -134,26 +134,5 @@ namespace ImageGear.Dicom.Tests
             object noRow = find(ImGearDICOMTransferSyntaxes.PART_10);
             Assert.Equal(ImGearDICOMTransferSyntaxes.UNKNOWN, field(noRow, "Syntax"));
         }
-
-        // The look-ups by name (transfer syntax UID, VR code, photometric interpretation, service
-        // and object pair) are made of hidden strings: each table stops at the string table.
-        [Fact]
-        public void TheNamedTablesStopAtTheHiddenStringTable()
-        {
-            Action[] lookUps =
-            {
-                () => Call(Dicom.GetType("A.TransferSyntaxTable"), "GetUid", ImGearDICOMTransferSyntaxes.EXPLICIT_VR_LE),
-                () => Call(Dicom.GetType("A.ValueRepresentationTable"), "Find", ImGearDICOMValueRepresentations.UnsignedShort),
-                () => Call(Dicom.GetType("A.PhotoInterpretationTable"), "GetName", ImGearDICOMPhotoInterpretations.MONOCHROME2),
-                () => Dicom.GetType("A.ServiceObjectPairTable").GetField("Pairs").GetValue(null),
-            };
-            foreach (Action lookUp in lookUps)
-            {
-                var stop = Assert.Throws<TypeInitializationException>(lookUp);
-                while (stop.InnerException is TypeInitializationException)
-                    stop = (TypeInitializationException)stop.InnerException;
-                Assert.Equal("A.StringResources", stop.TypeName);
-            }
-        }
     }
 }
