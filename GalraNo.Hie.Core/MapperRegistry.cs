@@ -66,9 +66,7 @@ namespace GalraNo.Hie.Core
                 object mapper;
                 if (mappers.TryGetValue(Tuple.Create(sourceType, typeof(TDestination)), out mapper))
                 {
-                    return (TDestination)typeof(IMapper<,>).MakeGenericType(sourceType, typeof(TDestination))
-                        .GetMethod("Map")
-                        .Invoke(mapper, new[] { source });
+                    return Invoke<TDestination>(mapper, sourceType, source);
                 }
             }
             var match = mappers.FirstOrDefault(m => m.Key.Item2 == typeof(TDestination) && m.Key.Item1.IsInstanceOfType(source));
@@ -76,9 +74,23 @@ namespace GalraNo.Hie.Core
             {
                 throw new InvalidOperationException("No mapper is registered from " + source.GetType().Name + " to " + typeof(TDestination).Name);
             }
-            return (TDestination)typeof(IMapper<,>).MakeGenericType(match.Key.Item1, typeof(TDestination))
-                .GetMethod("Map")
-                .Invoke(match.Value, new[] { source });
+            return Invoke<TDestination>(match.Value, match.Key.Item1, source);
+        }
+
+        /// <summary>The mapper's Map; an exception it throws reaches the caller as thrown, not wrapped by the reflective call.</summary>
+        private static TDestination Invoke<TDestination>(object mapper, Type sourceType, object source)
+        {
+            try
+            {
+                return (TDestination)typeof(IMapper<,>).MakeGenericType(sourceType, typeof(TDestination))
+                    .GetMethod("Map")
+                    .Invoke(mapper, new[] { source });
+            }
+            catch (System.Reflection.TargetInvocationException e)
+            {
+                System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(e.InnerException).Throw();
+                throw;
+            }
         }
     }
 }

@@ -47,6 +47,37 @@ namespace GalraNo.Interfaces.Common
 
         public object PatAptHistCollection { get; set; }
 
+        /// <summary>
+        /// The agent's interface id: intrf_interface_ids.interface_id of the row named as the agent;
+        /// Guid.Empty when the agent has no row there.
+        /// </summary>
+        public Guid Id
+        {
+            get
+            {
+                if (!id.HasValue)
+                {
+                    using (GalraNo.Data.DatabaseClient db = CreateDBClient())
+                    {
+                        Guid value;
+                        id = Guid.TryParse(db.ExecuteSmartValue("SELECT interface_id FROM intrf_interface_ids WHERE interface_name = @interface_name",
+                            new GalraNo.Data.SmartParam("@interface_name", Name)).GetString(), out value) ? value : Guid.Empty;
+                    }
+                }
+                return id.Value;
+            }
+        }
+
+        private Guid? id;
+
+        /// <summary>What the agent logged while it ran (kept for the queue entry's activity record).</summary>
+        public AgentActivity Activity
+        {
+            get { return activity; }
+        }
+
+        private readonly AgentActivity activity = new AgentActivity();
+
         /// <summary>The external system of the message being processed.</summary>
         public string ExternalSystemID { get; set; }
 
@@ -89,6 +120,7 @@ namespace GalraNo.Interfaces.Common
 
         private void Write(LogLevel level, string message)
         {
+            activity.Add(level, message);
             var writer = LogWriter as LogWriter;
             var coreLogger = LogWriter as ICoreLogger;
             if (writer != null)
@@ -112,5 +144,51 @@ namespace GalraNo.Interfaces.Common
                 }
             }
         }
+    }
+
+    /// <summary>The entries an agent logged, in order; Serialize gives them as one text.</summary>
+    [Serializable]
+    public class AgentActivity
+    {
+        private readonly System.Collections.Generic.List<ActivityEntry> activityList = new System.Collections.Generic.List<ActivityEntry>();
+
+        internal void Add(LogLevel level, string message)
+        {
+            lock (activityList)
+            {
+                activityList.Add(new ActivityEntry(DateTime.Now, level, message));
+            }
+        }
+
+        public string Serialize()
+        {
+            var text = new System.Text.StringBuilder();
+            lock (activityList)
+            {
+                foreach (ActivityEntry entry in activityList)
+                {
+                    text.AppendFormat("{0:yyyy-MM-dd HH:mm:ss.fff} {1} {2}", entry.Time, entry.Level, entry.Message).AppendLine();
+                }
+            }
+            return text.ToString();
+        }
+    }
+
+    /// <summary>One logged entry of an agent's activity.</summary>
+    [Serializable]
+    public class ActivityEntry
+    {
+        public ActivityEntry(DateTime time, LogLevel level, string message)
+        {
+            Time = time;
+            Level = level;
+            Message = message;
+        }
+
+        public DateTime Time { get; private set; }
+
+        public LogLevel Level { get; private set; }
+
+        public string Message { get; private set; }
     }
 }

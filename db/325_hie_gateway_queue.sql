@@ -3,3 +3,5 @@
 ALTER TABLE intrf_queue ADD COLUMN IF NOT EXISTS external_msg text;
 ALTER TABLE intrf_queue ADD COLUMN IF NOT EXISTS parameters text;
 ALTER TABLE intrf_queue ADD COLUMN IF NOT EXISTS activity text;
+-- An agent's interface id (the gateway's export proxies report it).
+ALTER TABLE intrf_interface_ids ADD COLUMN IF NOT EXISTS interface_id uuid;

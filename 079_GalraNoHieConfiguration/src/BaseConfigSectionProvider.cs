@@ -235,7 +235,9 @@ namespace GalraNo.Hie.Configuration
             // then the exe config.
             if (configPath.IsNullOrEmpty())
             {
-                if (!string.IsNullOrEmpty(HttpRuntime.AppDomainId))
+                // HttpRuntime.AppDomainId is this app domain's ".domainId" data; it is read directly because under Mono
+                // the first touch of HttpRuntime hands the process's configuration system over to web.config.
+                if (!string.IsNullOrEmpty(AppDomain.CurrentDomain.GetData(".domainId") as string))
                 {
                     return WebConfigurationManager.OpenWebConfiguration("~");
                 }

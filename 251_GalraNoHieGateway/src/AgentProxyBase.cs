@@ -321,7 +321,7 @@ namespace GalraNo.Hie.Gateway
             {
                 // The log writer is disposed explicitly before agentInfo. With the default
                 // GetLogger this is the shared HIELogger instance.
-                agentInfo.LogWriter.Dispose();
+                ((IDisposable)agentInfo.LogWriter).Dispose();
                 agentInfo.Dispose();
             }
         }

@@ -203,7 +203,7 @@ namespace GalraNo.Hie.Gateway
             }
             else
             {
-                return this.agentInfo.UserID;
+                return this.agentInfo.Options[AgentOption.Interface_User_Id.ToString()].GetInt32();
             }
         }
 

@@ -193,7 +193,7 @@ namespace GalraNo.Hie.Gateway
             int userId;
             return int.TryParse(iRem.GetNodeValue("/iREM/header/user/id"), out userId)
                 ? userId
-                : agentInfo.UserID;
+                : agentInfo.Options[AgentOption.Interface_User_Id.ToString()].GetInt32();
         }
 
         /// <summary>

@@ -65,8 +65,26 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Xds
     public partial class Mdn
     {
         public string MDNAgentName { get; set; }
+        [System.Xml.Serialization.XmlIgnore]
         public Uri AcksToUri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("AcksToUri")]
+        public string AcksToUriText
+        {
+            get { return AcksToUri == null ? null : AcksToUri.OriginalString; }
+            set { AcksToUri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
         public GalraNo.Hie.Configuration.ConfigSections.SecurityElement Security { get; set; }
+        [System.Xml.Serialization.XmlIgnore]
         public Uri MDNUri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("MDNUri")]
+        public string MDNUriText
+        {
+            get { return MDNUri == null ? null : MDNUri.OriginalString; }
+            set { MDNUri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
     }
 }

@@ -69,7 +69,16 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration
     /// <summary>A RHIO's provider directory search through Mirth: the channel's address and the directories searched.</summary>
     public class MirthHpd
     {
+        [System.Xml.Serialization.XmlIgnore]
         public System.Uri MirthUrl { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("MirthUrl")]
+        public string MirthUrlText
+        {
+            get { return MirthUrl == null ? null : MirthUrl.OriginalString; }
+            set { MirthUrl = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
         public bool HpdEnabled { get; set; }
         public List<HpdDirectory> HpdDirectories { get; set; }
     }

@@ -137,21 +137,48 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Pix
 
     public partial class PatientFeed
     {
+        [System.Xml.Serialization.XmlIgnore]
         public Uri PatientFeedUri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("PatientFeedUri")]
+        public string PatientFeedUriText
+        {
+            get { return PatientFeedUri == null ? null : PatientFeedUri.OriginalString; }
+            set { PatientFeedUri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
 
         public SecurityElement Security { get; set; }
     }
 
     public partial class PixQuery
     {
+        [System.Xml.Serialization.XmlIgnore]
         public Uri PixQueryUri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("PixQueryUri")]
+        public string PixQueryUriText
+        {
+            get { return PixQueryUri == null ? null : PixQueryUri.OriginalString; }
+            set { PixQueryUri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
 
         public SecurityElement Security { get; set; }
     }
 
     public partial class Pdq
     {
+        [System.Xml.Serialization.XmlIgnore]
         public Uri PdqUri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("PdqUri")]
+        public string PdqUriText
+        {
+            get { return PdqUri == null ? null : PdqUri.OriginalString; }
+            set { PdqUri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
 
         public SecurityElement Security { get; set; }
     }

@@ -39,7 +39,16 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Xds
 
     public partial class PublishingRepository
     {
+        [System.Xml.Serialization.XmlIgnore]
         public Uri PublishingRepositoryUri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("PublishingRepositoryUri")]
+        public string PublishingRepositoryUriText
+        {
+            get { return PublishingRepositoryUri == null ? null : PublishingRepositoryUri.OriginalString; }
+            set { PublishingRepositoryUri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
 
         public SecurityElement Security { get; set; }
     }
@@ -53,21 +62,48 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Xds
 
     public partial class InitiatingGatewayQuery
     {
+        [System.Xml.Serialization.XmlIgnore]
         public Uri InitiatingGatewayQueryUri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("InitiatingGatewayQueryUri")]
+        public string InitiatingGatewayQueryUriText
+        {
+            get { return InitiatingGatewayQueryUri == null ? null : InitiatingGatewayQueryUri.OriginalString; }
+            set { InitiatingGatewayQueryUri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
 
         public SecurityElement Security { get; set; }
     }
 
     public partial class InitiatingGatewayRetrieve
     {
+        [System.Xml.Serialization.XmlIgnore]
         public Uri InitiatingGatewayRetrieveUri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("InitiatingGatewayRetrieveUri")]
+        public string InitiatingGatewayRetrieveUriText
+        {
+            get { return InitiatingGatewayRetrieveUri == null ? null : InitiatingGatewayRetrieveUri.OriginalString; }
+            set { InitiatingGatewayRetrieveUri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
 
         public SecurityElement Security { get; set; }
     }
 
     public partial class LocalCommunity
     {
+        [System.Xml.Serialization.XmlIgnore]
         public Uri RegistryUri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("RegistryUri")]
+        public string RegistryUriText
+        {
+            get { return RegistryUri == null ? null : RegistryUri.OriginalString; }
+            set { RegistryUri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
 
         public SecurityElement Security { get; set; }
 
@@ -80,7 +116,16 @@ namespace GalraNo.Hie.Gateway.Contracts.Configuration.Xds
 
         public string Oid { get; set; }
 
+        [System.Xml.Serialization.XmlIgnore]
         public Uri Uri { get; set; }
+
+        // System.Uri has no parameterless constructor, so the XML settings carry the address as text.
+        [System.Xml.Serialization.XmlElement("Uri")]
+        public string UriText
+        {
+            get { return Uri == null ? null : Uri.OriginalString; }
+            set { Uri = string.IsNullOrEmpty(value) ? null : new System.Uri(value); }
+        }
 
         public SecurityElement Security { get; set; }
     }

@@ -8,7 +8,7 @@ namespace GalraNo.Interfaces.BusinessLogicLayer
     {
     }
 
-    public class CrossReferenceManager
+    public partial class CrossReferenceManager
     {
     }
 

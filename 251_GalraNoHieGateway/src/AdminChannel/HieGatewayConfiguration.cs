@@ -803,7 +803,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel
                         hieConsentRule.PracticeName = practiceInfo.PracticeName;
                     }
 
-                    var externalSystemInfo = GetExternalSystemInfo(hieConsentRule.ExternalSystemId);
+                    var externalSystemInfo = GetExternalSystemInfo(Convert.ToInt32(hieConsentRule.ExternalSystemId));
                     if (externalSystemInfo != null)
                     {
                         hieConsentRule.ExternalSystemName = externalSystemInfo.Name;

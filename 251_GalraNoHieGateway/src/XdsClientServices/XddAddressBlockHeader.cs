@@ -35,6 +35,10 @@ namespace GalraNo.Hie.Gateway.XdsClientServices {
         public string[] To { get; set; }
         [System.Xml.Serialization.XmlElementAttribute(ElementName = "metadata-level")]
         public string MetadataLevel { get; set; }
+        // The sender's request for a final-destination delivery notification (MDN), as the Direct
+        // delivery-notification guide names it; no source of this product gives the element.
+        [System.Xml.Serialization.XmlElementAttribute(ElementName = "x-direct-final-destination-delivery")]
+        public bool Mdn { get; set; }
         #endregion
     }
 }

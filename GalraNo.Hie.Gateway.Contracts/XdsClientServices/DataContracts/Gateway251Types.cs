@@ -212,6 +212,7 @@ namespace GalraNo.Hie.Gateway.Contracts.XdsClientServices.DataContracts
 
     public class PublishDocumentRequest
     {
+        public byte[] Content { get; set; }
         public List<IntendedRecipient> IntendedRecipients { get; set; }
         public DomainPatientId MasterPatientId { get; set; }
         public DocumentMetadata DocumentMetadata { get; set; }
@@ -494,7 +495,11 @@ namespace GalraNo.Hie.Gateway.Contracts.XdsClientServices.DataContracts
         public string Country { get; set; }
     }
 
+    /// <summary>The documents read from XDM media (each document's metadata with its content) and the media's style sheet.</summary>
     public class OpenXdmResponseDto
     {
+        public List<Tuple<DocumentMetadata, byte[]>> Documents { get; set; }
+        public byte[] StyleSheetData { get; set; }
+        public string StyleSheetUri { get; set; }
     }
 }

@@ -16,5 +16,12 @@ namespace GalraNo.Hie.Gateway.AdminChannel.Agent
         {
             this.config = config;
         }
+
+        /// <summary>The agents of the given types.</summary>
+        public System.Collections.Generic.List<AgentDto> GetAgents(AgentRequest agentTypes)
+        {
+            // The entity and its DTO carry no columns in these sources: there is nothing to read the rows into.
+            throw new System.NotSupportedException("Agents" + ": the agent entity has no mapped table in this build.");
+        }
     }
 }

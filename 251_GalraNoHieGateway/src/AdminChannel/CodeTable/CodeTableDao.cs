@@ -14,5 +14,12 @@ namespace GalraNo.Hie.Gateway.AdminChannel.CodeTable
         {
             this.config = config;
         }
+
+        /// <summary>The items of one code table.</summary>
+        public System.Collections.Generic.List<CodeTableDto> GetCodeItems(string codeType)
+        {
+            // The entity and its DTO carry no columns in these sources: there is nothing to read the rows into.
+            throw new System.NotSupportedException("Code table '" + codeType + "'" + ": the code table entity has no mapped table in this build.");
+        }
     }
 }

@@ -41,7 +41,8 @@ namespace GalraNo.Hie.Gateway.AdminChannel.ExternalSystem
                         return externalSystemDataContext.ExternalSystem.Select(obj => new ExternalSystemDto
                         {
                             ExternalSystemBaseId = obj.ExternalSystemBaseId,
-                            ExternalSystemId = obj.ExternalSystemId,
+                            ExternalSystemId = obj.Id,
+                            Name = obj.Name,
                             ExternalSystemBaseTypeDto = new ExternalSystemBaseTypeDto
                             {
                                 VendorTypeId = obj.ExternalSystemBaseType.VendorTypeId,
@@ -69,6 +70,12 @@ namespace GalraNo.Hie.Gateway.AdminChannel.ExternalSystem
             }
         }
 
+        /// <summary>The external system with this id from the cached list; null when there is none.</summary>
+        public ExternalSystemDto GetExternalSystem(int externalSystemId)
+        {
+            return GetExternalSystems().FirstOrDefault(e => e.ExternalSystemId == externalSystemId);
+        }
+
         /// <summary>
         /// Always queries the database and skips the cache, so it reflects changes the cached list
         /// may not show yet. Returns null when no row has this id.
@@ -77,10 +84,11 @@ namespace GalraNo.Hie.Gateway.AdminChannel.ExternalSystem
         {
             using (var externalSystemDataContext = new ExternalSystemDataContext(config.ConnectionString))
             {
-                return externalSystemDataContext.ExternalSystem.Where(e => e.ExternalSystemId == externalSystemId)
+                return externalSystemDataContext.ExternalSystem.Where(e => e.Id == externalSystemId)
                     .Select(obj => new ExternalSystemDto
                     {
-                        ExternalSystemId = obj.ExternalSystemId,
+                        ExternalSystemId = obj.Id,
+                        Name = obj.Name,
                         ExternalSystemBaseId = obj.ExternalSystemBaseId,
                         ExternalSystemBaseTypeDto = new ExternalSystemBaseTypeDto
                         {

@@ -13,5 +13,12 @@ namespace GalraNo.Hie.Gateway.AdminChannel.MasterList
         {
             this.config = config;
         }
+
+        /// <summary>The items of one master list.</summary>
+        public System.Collections.Generic.List<Contracts.AdminChannelService.MasterList.MasterListDto> GetMasterListItems(string masterListType)
+        {
+            // The entity and its DTO carry no columns in these sources: there is nothing to read the rows into.
+            throw new System.NotSupportedException("Master list '" + masterListType + "'" + ": the master list entity has no mapped table in this build.");
+        }
     }
 }

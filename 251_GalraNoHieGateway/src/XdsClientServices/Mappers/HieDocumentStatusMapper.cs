@@ -11,9 +11,12 @@ namespace GalraNo.Hie.Gateway.XdsClientServices.Mappers
         {
             switch (source)
             {
+                // An available document is an approved one (the query for available documents asks
+                // for Approved entries).
+                case HieDocumentStatus.Available:
                 case HieDocumentStatus.Approved:
-                    // Only Approved and Deprecated map to a registry status; the enum name is
-                    // passed to GetStatus, so renaming a member changes the lookup.
+                    // Approved and Deprecated map to a registry status; the enum name is passed to
+                    // GetStatus, so renaming a member changes the lookup.
                     return HieDocumentStatus.Approved.ToString().GetStatus();
                 case HieDocumentStatus.Deprecated:
                     return HieDocumentStatus.Deprecated.ToString().GetStatus();

@@ -2,13 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Runtime.Serialization;
 
-namespace GalraNo.Hie.Gateway.XdsClientServices.Mappers
-{
-    public class PublishDocumentRequestDtoToDocumentBoMapper
-    {
-    }
-
-}
 
 namespace GalraNo.Hie.Gateway.XdsClientServices.Mappers
 {
