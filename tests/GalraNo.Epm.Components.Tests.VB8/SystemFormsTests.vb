@@ -71,4 +71,38 @@ Public Class SystemFormsTests
         Assert.Equal({"Find:balance", "Close"}, events)
     End Sub
 
+    ' A maintenance screen that lists rows (significant events administration, ModeSigEventsMaint) as
+    ' a host opens it: the session's database object is started first (DBInitDSN, which stops at 170's
+    ' kernel32/advapi32 calls), then the screen is opened with it. Its list fill (LoadTable's
+    ' DBLoadArray on sig_events_admin) finds the database object unstarted (error 91 in the database
+    ' layer): the screen's error message is the first window and the list stays empty.
+    <Fact>
+    Public Sub SigEventsListFillStopsAtTheUnstartedDatabase()
+        Dim oODBC As New GalraNo.Epm.Components.Odbc.NGEPMCDB()
+        Dim started = Record.Exception(Function() oODBC.DBInitDSN("Interface58UD2"))
+        Assert.True(TypeOf started Is DllNotFoundException OrElse TypeOf started Is EntryPointNotFoundException, If(started Is Nothing, "no failure", started.ToString()))
+
+        Dim oForms As New MITAREXSystemForms(New GalraNo.Epm.Components.Misc.MITAREXMisc(), oODBC, Nothing, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(), Nothing, Nothing)
+        oForms.DisplayForm = oForms.ModeSigEventsMaint
+        oForms.Mode = SystemFormsSigEventMode.ngSysFormSystemLevelOnly
+        Dim shown As New List(Of String)
+        Dim rows As Integer = -1
+        UiDriver.Run(Function()
+                         oForms.Go()
+                         Return True
+                     End Function,
+                     Sub(form)
+                         If form.Name <> "frmAMSigEvents" Then
+                             shown.Add(form.GetType().Name)
+                             form.Close()
+                         ElseIf Application.OpenForms.Count = 1 Then
+                             shown.Add(form.Name)
+                             rows = UiDriver.Find(Of GalraNo.Epm.Components.ListBox.MITAREXListBox)(form, "lstSigEventsAdmin").ListCount
+                             form.Close()
+                         End If
+                     End Sub)
+        Assert.Equal(New String() {"MessageBoxForm", "frmAMSigEvents"}, shown.ToArray())
+        Assert.Equal(0, rows)
+    End Sub
+
 End Class
