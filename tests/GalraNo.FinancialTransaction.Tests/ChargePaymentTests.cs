@@ -43,6 +43,7 @@ namespace GalraNo.FinancialTransaction.Tests
             db.ExecuteNonQuery("DELETE FROM transactions WHERE practice_id = @p", new SmartParam("@p", Practice));
             db.ExecuteNonQuery("DELETE FROM charges WHERE practice_id = @p", new SmartParam("@p", Practice));
             db.ExecuteNonQuery("DELETE FROM patient_procedure WHERE practice_id = @p", new SmartParam("@p", Practice));
+            db.ExecuteNonQuery("DELETE FROM patient_encounter WHERE enc_id = @e", new SmartParam("@e", encounterId));
         }
 
         private ChargeData NewCharge(decimal amount)
@@ -161,6 +162,29 @@ namespace GalraNo.FinancialTransaction.Tests
             read.Cob1Amt = read.LineItemBalance;
             engine.UpdateChargeAmounts(new[] { read });
             Assert.True(engine.IsLineItemBalanced(engine.GetChargeById(charge.ChargeId)));
+        }
+
+        // The payment job as the program joins it: a payment on a posted charge, then 194's manager
+        // recalculates the charge (113's charge screens call RecalculateChargeForEncounter) through 114's
+        // engines and 036's data access. None of 194, 114 and 036 has a member that writes a payment, so
+        // the payment line is the posting screens' (above). The job stops at the manager's first step:
+        // 036 reads the encounter's whole patient_encounter row, whose billing columns (cob1_payer_id
+        // the first of them) the local schema does not have.
+        [Fact]
+        public void ManagerRecalculationOfAPaidChargeStopsAtTheEncounterRead()
+        {
+            var engine = new ChargeEngine();
+            var charge = NewCharge(100m);
+            engine.CalculateBucketsForANewCharge(charge, payerId);
+            Assert.True(engine.AddPatientProceduresAndChargesForNewRentalEnc(new[] { charge }, new[] { ProcedureFor(charge) }));
+            PostPayment(charge, -60m);
+            db.ExecuteNonQuery("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr) VALUES (@e, '00001', @p, @person, 1)",
+                new SmartParam("@e", encounterId), new SmartParam("@p", Practice), new SmartParam("@person", personId));
+
+            var manager = new GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager();
+            var ex = Assert.Throws<IndexOutOfRangeException>(() => manager.RecalculateChargeForEncounter(charge.ChargeId, encounterId));
+            Assert.Equal("cob1_payer_id", ex.Message);
+            Assert.Equal(40m, engine.GetChargeById(charge.ChargeId).LineItemBalance);
         }
 
         [Fact]

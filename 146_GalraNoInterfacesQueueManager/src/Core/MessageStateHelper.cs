@@ -9,9 +9,10 @@ namespace GalraNo.Interfaces.QueueManager.Core
     {
         public static QueueEntryState.State GetStateFromString(string state)
         {
-            // Matching is exact and case-sensitive, so "new" or " NEW" fall to the default branch;
-            // a null string also reaches the default and throws.
-            switch (state)
+            // Matching ignores case, so the enum name a row's state is written as ("HoldingTank") reads back
+            // as the stored text ("HOLDINGTANK") does; " NEW" falls to the default branch, and a null string
+            // also reaches the default and throws.
+            switch (state != null ? state.ToUpperInvariant() : state)
             {
                 case "NEW":
                     return QueueEntryState.State.New;

@@ -12,7 +12,7 @@ namespace GalraNo.Interfaces.QueueManager.Processing
 	/// Re-runs one parked message through the import pipeline and records the outcome on the row
 	/// itself.
 	/// </summary>
-	public class HoldingTankAgent : IHoldingTankAgent
+	public class HoldingTankAgent : IHoldingTankAgent, IImporter
 	{
 		#region Constructor
 

@@ -593,7 +593,7 @@ namespace A
             Color? strokeColor = null;
             double strokeWidth = 0.0;
             double[] strokeDashes = null;
-            var childs = new List<TNC>(2);
+            var childs = new List<NopiElement>(2);
             var colorings = binding.W(childs);
             if (LineStyle != null)
             {
@@ -608,14 +608,14 @@ namespace A
                 var boundingBox = new Rect(graphicalFrame.BoundingBox.F, graphicalFrame.BoundingBox.G, graphicalFrame.BoundingBox.H, graphicalFrame.BoundingBox.I);
                 double angle = ShapeTransform != null ? ShapeTransform.RotationAngle : 0.0;
 
-                foreach (SNC coloring in colorings)
+                foreach (NopiPathItem coloring in colorings)
                 {
-                    SNC c = coloring;
+                    NopiPathItem c = coloring;
 
-                    TNC element = c.Element;
+                    NopiElement element = c.Element;
 
                     // Make sure the colour is intially uncoloured.
-                    element.ED = null;
+                    element.FillColor = null;
 
                     Brush fillBrush = null;
                     if (fillStyle != null)
@@ -646,28 +646,28 @@ namespace A
                         }
                     }
 
-                    element.FD = fillBrush;
+                    element.FillBrush = fillBrush;
 
                     // Paths with stroking turned off keep no width or colour, so no outline is
                     // drawn for them.
                     if (c.Stroke)
                     {
                         element.BD = strokeWidth;
-                        element.CD = strokeColor;
-                        element.DD = strokeDashes;
+                        element.StrokeColor = strokeColor;
+                        element.StrokeDashArray = strokeDashes;
                     }
 
                     graphicalFrame.CF(element);
                 }
             }
 
-            foreach (TNC child in childs)
+            foreach (NopiElement child in childs)
             {
                 child.BD = strokeWidth;
-                child.CD = strokeColor;
+                child.StrokeColor = strokeColor;
                 // Child elements are filled with the stroke colour, for example arrowheads. An
                 // open GVC path is left unfilled so it is not closed into a solid shape.
-                child.ED = child is GVC && !((GVC)child).IsClosed ? null : strokeColor;
+                child.FillColor = child is GVC && !((GVC)child).IsClosed ? null : strokeColor;
                 graphicalFrame.CF(child);
             }
 
@@ -732,7 +732,7 @@ namespace A
                 double min = double.MaxValue;
                 double max = double.MinValue;
 
-                foreach (TNC element in Y.BF)
+                foreach (NopiElement element in Y.BF)
                 {
                     if (element is YPC)
                     {
@@ -756,11 +756,11 @@ namespace A
 
                 if (offset != 0)
                 {
-                    foreach (TNC element in Y.BF)
+                    foreach (NopiElement element in Y.BF)
                     {
                         if (element is YPC)
                         {
-                            element.SC(0, offset);
+                            element.Offset(0, offset);
                         }
                     }
                 }

@@ -24,7 +24,7 @@ namespace A
         /// Guides are defined in order because later formulas refer to earlier ones by name;
         /// reordering them can leave a reference undefined.
         /// </summary>
-        protected override ICollection<SNC> T(ICollection<TNC> definitions)
+        protected override ICollection<NopiPathItem> T(ICollection<NopiElement> definitions)
         {
             Formula.D(JZC.B(7944), JZC.B(8237));
             Formula.D(JZC.B(1586), JZC.B(7988));
@@ -79,8 +79,8 @@ namespace A
             path.FF();
             path.QC();
 
-            SNC segment = new SNC(path, true, global::DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
-            List<SNC> segments = new List<SNC>(1);
+            NopiPathItem segment = new NopiPathItem(path, true, global::DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+            List<NopiPathItem> segments = new List<NopiPathItem>(1);
             segments.Add(segment);
             return segments;
         }

@@ -24,7 +24,7 @@ namespace A
         /// <summary>
         /// Each guide may use ones defined above it, so this list must keep its order.
         /// </summary>
-        protected override ICollection<SNC> T(ICollection<TNC> definitions)
+        protected override ICollection<NopiPathItem> T(ICollection<NopiElement> definitions)
         {
             Formula.D(JZC.B(6892), JZC.B(5723));
             Formula.D(JZC.B(6903), JZC.B(6914));
@@ -121,8 +121,8 @@ namespace A
             path.FF();
             path.QC();
 
-            SNC segment = new SNC(path, true, global::DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
-            List<SNC> segments = new List<SNC>(1);
+            NopiPathItem segment = new NopiPathItem(path, true, global::DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+            List<NopiPathItem> segments = new List<NopiPathItem>(1);
             segments.Add(segment);
             return segments;
         }

@@ -528,7 +528,7 @@ namespace A
         /// The formulas must be defined in this order before any X, Y or E call reads them, because
         /// later entries refer to names defined earlier.
         /// </summary>
-        protected override System.Collections.Generic.ICollection<SNC> T(System.Collections.Generic.ICollection<TNC> handles)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> T(System.Collections.Generic.ICollection<NopiElement> handles)
         {
             // calculated values
             this.Formula.D(JZC.B(1586), JZC.B(1591));
@@ -578,8 +578,8 @@ namespace A
             path.GF(this.ShapeTransform);
             path.FF();
             path.QC();
-            SNC shapePath = new SNC(path, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
-            System.Collections.Generic.List<SNC> paths = new System.Collections.Generic.List<SNC>(1);
+            NopiPathItem shapePath = new NopiPathItem(path, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+            System.Collections.Generic.List<NopiPathItem> paths = new System.Collections.Generic.List<NopiPathItem>(1);
             paths.Add(shapePath);
             return paths;
         }
@@ -597,7 +597,7 @@ namespace A
             this.Formula.D(JZC.B(11041), JZC.B(11651));
         }
 
-        protected override System.Collections.Generic.ICollection<SNC> T(System.Collections.Generic.ICollection<TNC> handles)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> T(System.Collections.Generic.ICollection<NopiElement> handles)
         {
             // calculated values
             this.Formula.D(JZC.B(12672), JZC.B(12675));
@@ -632,8 +632,8 @@ namespace A
             path.GF(this.ShapeTransform);
             path.FF();
             path.QC();
-            SNC shapePath = new SNC(path, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
-            System.Collections.Generic.List<SNC> paths = new System.Collections.Generic.List<SNC>(1);
+            NopiPathItem shapePath = new NopiPathItem(path, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+            System.Collections.Generic.List<NopiPathItem> paths = new System.Collections.Generic.List<NopiPathItem>(1);
             paths.Add(shapePath);
             return paths;
         }
@@ -653,8 +653,8 @@ namespace A
             this.Formula.D(JZC.B(1577), JZC.B(1549));
         }
 
-        protected override System.Collections.Generic.ICollection<SNC> T(
-            System.Collections.Generic.ICollection<TNC> handles)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> T(
+            System.Collections.Generic.ICollection<NopiElement> handles)
         {
             // Calculated values
             this.Formula.D(JZC.B(7944), JZC.B(12794));
@@ -769,12 +769,12 @@ namespace A
             c.GF(this.ShapeTransform);
             c.FF();
             c.QC();
-            SNC d = new SNC(a, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
-            SNC e = new SNC(b, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.DarkenLess);
-            SNC f = new SNC(c, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.None); // path fill 'none'
+            NopiPathItem d = new NopiPathItem(a, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+            NopiPathItem e = new NopiPathItem(b, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.DarkenLess);
+            NopiPathItem f = new NopiPathItem(c, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.None); // path fill 'none'
             // The order is front, back, outline. The outline comes last so it is drawn over both
             // fills.
-            System.Collections.Generic.List<SNC> g = new System.Collections.Generic.List<SNC>(3);
+            System.Collections.Generic.List<NopiPathItem> g = new System.Collections.Generic.List<NopiPathItem>(3);
             g.Add(d);
             g.Add(e);
             g.Add(f);

@@ -1,5 +1,5 @@
 using System.Windows.Media.TextFormatting;
-using UQC;
+using static Drarivan.PresentationsKnowledge.UQC;
 
 namespace A
 {

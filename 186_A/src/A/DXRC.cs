@@ -590,7 +590,7 @@ namespace A {
                 }
                 // FirstLineHeight is preset to 0 so that .Value is still defined if H leaves it
                 // untouched.
-                var unsetMetrics = new PSC();
+                var unsetMetrics = new KRC();
                 unsetMetrics.FirstLineHeight = 0.0;
                 context.Formatter.H(current, unsetMetrics);
                 return spacing + unsetMetrics.FirstLineHeight.Value;
@@ -608,7 +608,7 @@ namespace A {
                         return spacing + currentLineSpacing.Top.Value;
                     }
                 }
-                var autoMetrics = new PSC();
+                var autoMetrics = new KRC();
                 autoMetrics.FirstLineHeight = 0.0;
                 context.Formatter.H(current, autoMetrics);
                 return spacing + autoMetrics.FirstLineHeight.Value;
@@ -630,7 +630,7 @@ namespace A {
                         }
                         return spacing + previousLineSpacing.Bottom.Value;
                     }
-                    var exactAutoMetrics = new PSC();
+                    var exactAutoMetrics = new KRC();
                     exactAutoMetrics.FirstLineHeight = 0.0;
                     context.Formatter.H(current, exactAutoMetrics);
                     // With contextual spacing, the two heights give their difference; otherwise
@@ -641,7 +641,7 @@ namespace A {
                 if (currentLineSpacing.Top.SpacingType == YOC.B) {
                     return spacing + (contextual ? Math.Abs(previousLineSpacing.Bottom.Value - currentLineSpacing.Top.Value) : Math.Max(previousLineSpacing.Bottom.Value, currentLineSpacing.Top.Value));
                 }
-                var exactMultipleMetrics = new PSC();
+                var exactMultipleMetrics = new KRC();
                 exactMultipleMetrics.FirstLineHeight = 0.0;
                 context.Formatter.H(current, exactMultipleMetrics);
                 // The current Top.Value acts as a multiplier on the measured first-line height.
@@ -660,7 +660,7 @@ namespace A {
             if (currentLineSpacing.Top.SpacingType == YOC.B) {
                 return spacing + (contextual ? Math.Abs(previous.LastLineHeight - currentLineSpacing.Top.Value) : Math.Max(previous.LastLineHeight, currentLineSpacing.Top.Value));
             }
-            var multipleMetrics = new PSC();
+            var multipleMetrics = new KRC();
             multipleMetrics.FirstLineHeight = 0.0;
             context.Formatter.H(current, multipleMetrics);
             var lineHeight = currentLineSpacing.Top.Value * multipleMetrics.FirstLineHeight.Value;

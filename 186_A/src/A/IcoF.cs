@@ -127,14 +127,14 @@ namespace A {
 			// decoration.
 			decorations.Remove(decorations[0]);
 			decorations.Add(decoration);
-			target.BB<TextDecorationCollection>(TVC.F(WNC.S, decorations));
+			target.BB<TextDecorationCollection>(TVC.F(NopiRunElement.TextDecorationsProperty, decorations));
 		}
 
 			/// <summary>
 			/// Draws an underline as a line shape on the run; a decoration without a pen draws
 			/// nothing.
 			/// </summary>
-			public static void B(WNC run, TextDecoration decoration)
+			public static void B(NopiRunElement run, TextDecoration decoration)
 		{
 			if (decoration.Pen == null)
 			{
@@ -172,7 +172,7 @@ namespace A {
 			// When a neighbouring run has the same dash pattern, the run's own metric position and
 			// thickness are used so adjoining underlines line up; otherwise the typeface values
 			// are scaled by the em size.
-			if (HasSameDashes(FindDecoration(run.Previous as WNC, TextDecorationLocation.Underline), decoration) || HasSameDashes(FindDecoration(run.Next as WNC, TextDecorationLocation.Underline), decoration))
+			if (HasSameDashes(FindDecoration(run.Previous as NopiRunElement, TextDecorationLocation.Underline), decoration) || HasSameDashes(FindDecoration(run.Next as NopiRunElement, TextDecorationLocation.Underline), decoration))
 				{
 					offset += run.Metrics.UnderlinePosition;
 					thickness = run.Metrics.UnderlineThickness;
@@ -196,7 +196,7 @@ namespace A {
 		/// <summary>
 		/// Draws a black strikethrough placed from the typeface metrics scaled by the em size.
 		/// </summary>
-		public static void C(WNC run) {
+		public static void C(NopiRunElement run) {
 			GVC line;
 			line = GVC.HE(run.BindingElement, null, false);
 			line.CD = global::System.Windows.Media.Color.FromRgb(0, 0, 0);
@@ -216,13 +216,13 @@ namespace A {
 			run.LD(line);
 		}
 
-		private static TextDecoration FindDecoration(WNC run, TextDecorationLocation location) {
+		private static TextDecoration FindDecoration(NopiRunElement run, TextDecorationLocation location) {
 			if (run == null || run.Style == null) {
 				return null;
 			}
 			TextDecorationCollection textDecorationCollection;
 			textDecorationCollection = null;
-			if (run.Style.Z(WNC.S, ref textDecorationCollection))
+			if (run.Style.Z(NopiRunElement.TextDecorationsProperty, ref textDecorationCollection))
 				{
 					foreach (TextDecoration item in textDecorationCollection)
 						{

@@ -142,19 +142,19 @@ namespace A
                 {
                     if (UE.BeginCell.H == cell.Reference.H)
                     {
-                        EOC.K(border, IGBorderEdgeType.Top);
+                        EOC.ResetEdge(border, IGBorderEdgeType.Top);
                     }
                     if (UE.BeginCell.G == cell.Reference.G)
                     {
-                        EOC.K(border, IGBorderEdgeType.Right);
+                        EOC.ResetEdge(border, IGBorderEdgeType.Right);
                     }
                     if (UE.EndCell.H == cell.Reference.H)
                     {
-                        EOC.K(border, IGBorderEdgeType.Bottom);
+                        EOC.ResetEdge(border, IGBorderEdgeType.Bottom);
                     }
                     if (UE.EndCell.G == cell.Reference.G)
                     {
-                        EOC.K(border, IGBorderEdgeType.Left);
+                        EOC.ResetEdge(border, IGBorderEdgeType.Left);
                         // Ends the method here. It is the last check in this branch anyway, so
                         // nothing is skipped.
                         return;
@@ -164,19 +164,19 @@ namespace A
                 {
                     if (UE.BeginCell.H == cell.Reference.H)
                     {
-                        EOC.K(border, IGBorderEdgeType.Top);
+                        EOC.ResetEdge(border, IGBorderEdgeType.Top);
                     }
                     if (UE.BeginCell.G == cell.Reference.G)
                     {
-                        EOC.K(border, IGBorderEdgeType.Left);
+                        EOC.ResetEdge(border, IGBorderEdgeType.Left);
                     }
                     if (UE.EndCell.H == cell.Reference.H)
                     {
-                        EOC.K(border, IGBorderEdgeType.Bottom);
+                        EOC.ResetEdge(border, IGBorderEdgeType.Bottom);
                     }
                     if (UE.EndCell.G == cell.Reference.G)
                     {
-                        EOC.K(border, IGBorderEdgeType.Right);
+                        EOC.ResetEdge(border, IGBorderEdgeType.Right);
                     }
                 }
             }

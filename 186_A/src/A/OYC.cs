@@ -23,7 +23,7 @@ namespace A
         /// Builds three figures in a fixed order: the filled arrow body, a darkened shade under the
         /// curve, and a stroke-only outline.
         /// </summary>
-        protected override System.Collections.Generic.ICollection<SNC> T(System.Collections.Generic.ICollection<TNC> elements)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> T(System.Collections.Generic.ICollection<NopiElement> elements)
         {
             // Formulae
             Formula.D(JZC.B(7944), JZC.B(12794));
@@ -143,10 +143,10 @@ namespace A
 
             // Only the outline is stroked. The body uses the normal fill, and the shade uses the
             // darken-less variant of the same fill.
-            SNC arrowFigure = new SNC(arrowPath, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
-            SNC shadeFigure = new SNC(shadePath, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.DarkenLess);
-            SNC outlineFigure = new SNC(outlinePath, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.None);
-            System.Collections.Generic.List<SNC> figures = new System.Collections.Generic.List<SNC>(3);
+            NopiPathItem arrowFigure = new NopiPathItem(arrowPath, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+            NopiPathItem shadeFigure = new NopiPathItem(shadePath, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.DarkenLess);
+            NopiPathItem outlineFigure = new NopiPathItem(outlinePath, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.None);
+            System.Collections.Generic.List<NopiPathItem> figures = new System.Collections.Generic.List<NopiPathItem>(3);
             figures.Add(arrowFigure);
             figures.Add(shadeFigure);
             figures.Add(outlineFigure);

@@ -106,7 +106,7 @@ namespace A
             return gradient;
         }
 
-        public override TNC OC(JWD document)
+        public override NopiElement Clone(JWD document)
         {
             RYC copy = new RYC(document.CreateElement(string.Empty, JZC.B(4398), JZC.B(1060)) as VCD);
             copy.JD(this);

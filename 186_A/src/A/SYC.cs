@@ -3,11 +3,11 @@ using System.Windows;
 
 namespace A
 {
-    internal class SYC : TNC
+    internal class SYC : NopiElement
     {
         private SYC(VCD element) : base(element) { }
 
-        public override double MC
+        public override double X
         {
             get
             {
@@ -19,7 +19,7 @@ namespace A
             }
         }
 
-        public override double NC
+        public override double Y
         {
             get
             {
@@ -82,7 +82,7 @@ namespace A
             return ellipse;
         }
 
-        public override TNC OC(JWD document)
+        public override NopiElement Clone(JWD document)
         {
             SYC copy = new SYC(document.CreateElement(string.Empty, JZC.B(678), JZC.B(1060)) as VCD);
             copy.JD(this);
@@ -93,9 +93,9 @@ namespace A
         /// Moving shifts the bounding box in the base class and the centre here, so the two stay in
         /// step.
         /// </summary>
-        public override void SC(double dx, double dy)
+        public override void Offset(double dx, double dy)
         {
-            base.SC(dx, dy);
+            base.Offset(dx, dy);
             MC += dx;
             NC += dy;
         }
@@ -104,7 +104,7 @@ namespace A
         /// Places the ellipse with its box corner at x, y and its centre one radius further in.
         /// Width, height and the other arguments are ignored, so the size is unchanged.
         /// </summary>
-        public override void TC(double x, double y, double width, double height, double extra, System.Windows.FlowDirection flowDirection, UVC layout)
+        public override void Arrange(double x, double y, double width, double height, double extra, System.Windows.FlowDirection flowDirection, UVC layout)
         {
             MC = x + TF;
             NC = y + UF;

@@ -19,7 +19,7 @@ namespace A
 		}
 
 
-		protected override ICollection<SNC> T( ICollection<TNC> vertices )
+		protected override ICollection<NopiPathItem> T( ICollection<NopiElement> vertices )
 		{
 			Formula.D("midX", "dyPos");
 			Formula.D("hypotW", "r");
@@ -67,10 +67,10 @@ namespace A
 			bool ignore = frame.GF( ShapeTransform );
 			frame.FF();
 			frame.QC();
-			SNC bkgnd = new SNC( frame, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm );
+			NopiPathItem bkgnd = new NopiPathItem( frame, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm );
 
 			// make single result
-			List<SNC> total = new List<SNC>( 1 );
+			List<NopiPathItem> total = new List<NopiPathItem>( 1 );
 			total.Add( bkgnd );
 			return total;
 		}

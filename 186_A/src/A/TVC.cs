@@ -219,7 +219,7 @@ namespace A
         /// except through some other methods.
         /// </remarks>
         public static TVC F<TTarget>(DependencyProperty property, object value)
-            where TTarget : TNC
+            where TTarget : NopiElement
         {
             // This is the only factory that sets an explicit target type. All the others go
             // through the owner-type fallback.

@@ -24,7 +24,7 @@ namespace A
 		}
 
 
-		protected override ICollection<SNC> T( ICollection<TNC> vertices )
+		protected override ICollection<NopiPathItem> T( ICollection<NopiElement> vertices )
 		{
 			Formula.D("midX", "r" );
 			Formula.D("dxPos", "dyPos" );
@@ -65,11 +65,11 @@ namespace A
 			fill.QC();
 
 			// make single result
-			SNC bkgnd = new SNC( frame, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm );
+			NopiPathItem bkgnd = new NopiPathItem( frame, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm );
 			// Fill mode None keeps this second path as stroke only, so it never covers the
 			// background fill.
-			SNC fillOnly = new SNC( fill, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.None );
-			List<SNC> total = new List<SNC>( 2 );
+			NopiPathItem fillOnly = new NopiPathItem( fill, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.None );
+			List<NopiPathItem> total = new List<NopiPathItem>( 2 );
 			total.Add( bkgnd );
 			total.Add( fillOnly );
 			return total;

@@ -130,12 +130,12 @@ namespace A
                     // type is treated as a separate setter.
                     if (setter.Property.Name == childSetter.Property.Name && setter.TargetType == childSetter.TargetType)
                     {
-                        if (setter.Property.Name == UNC.J.Name)
+                        if (setter.Property.Name == NopiTextElement.FontFamilyProperty.Name)
                         {
-                            // Font family clashes are settled by XPC.C, which can write into
+                            // Font family clashes are settled by XPC.AddRunFonts, which can write into
                             // outStyle. styleB's setter is copied only when that call returns
                             // false.
-                            if (!XPC.C(styleA, styleB, outStyle, context))
+                            if (!XPC.AddRunFonts(styleA, styleB, outStyle, context))
                             {
                                 outStyle.Setters.Add(childSetter.G());
                             }
@@ -395,14 +395,14 @@ namespace A
             {
                 fontSize *= bodyProperties.FontScale / 100d;
             }
-            Setters.Add(TVC.F(UNC.K, fontSize * YSC.B));
+            Setters.Add(TVC.F(NopiTextElement.FontSizeProperty, fontSize * YSC.B));
 
             if (runProperties.Kerning != 0)
             {
                 Setters.Add(TVC.F(IXC.A, runProperties.Kerning));
             }
 
-            Setters.Add(TVC.F(UNC.O, runProperties.V()));
+            Setters.Add(TVC.F(NopiTextElement.ForegroundProperty, runProperties.V()));
 
             TextFontType font = runProperties.X();
             if (font != null && font.Typeface != null)
@@ -410,7 +410,7 @@ namespace A
                 string typeface = font.Typeface.Value;
                 if (!string.IsNullOrEmpty(typeface))
                 {
-                    Setters.Add(TVC.F(UNC.J, new System.Windows.Media.FontFamilyConverter().ConvertFromString(typeface)));
+                    Setters.Add(TVC.F(NopiTextElement.FontFamilyProperty, new System.Windows.Media.FontFamilyConverter().ConvertFromString(typeface)));
                 }
             }
 
@@ -418,17 +418,17 @@ namespace A
             // defer them against inherited values.
             if (runProperties.IsBold)
             {
-                Setters.Add(TVC.F(true, UNC.N, FontWeights.Bold, false, true)); // toggle
+                Setters.Add(TVC.F(true, NopiTextElement.FontWeightProperty, FontWeights.Bold, false, true)); // toggle
             }
 
             if (runProperties.IsItalic)
             {
-                Setters.Add(TVC.F(true, UNC.M, FontStyles.Italic, false, true)); // toggle
+                Setters.Add(TVC.F(true, NopiTextElement.FontStyleProperty, FontStyles.Italic, false, true)); // toggle
             }
 
             if (runProperties.Strike != TextStrikeValues.NoStrike)
             {
-                Setters.Add(TVC.F(true, WNC.S, System.Windows.TextDecorations.Strikethrough.Clone(), false, true)); // toggle, TextDecorations - solo line strikethrough
+                Setters.Add(TVC.F(true, NopiRunElement.TextDecorationsProperty, System.Windows.TextDecorations.Strikethrough.Clone(), false, true)); // toggle, TextDecorations - solo line strikethrough
             }
             // No underline is added when W returns no brush. Dashed patterns use a 0.5 pen width
             // and their heavy forms use 1. The dash lengths scale with the pen width.
@@ -493,7 +493,7 @@ namespace A
                     // custom pen. Only that one line is kept in the collection.
                     decorations.Remove(decorations[0]);
                     decorations.Add(underline);
-                    Setters.Add(TVC.F(WNC.S, decorations)); // TextDecorations - solo line underline
+                    Setters.Add(TVC.F(NopiRunElement.TextDecorationsProperty, decorations)); // TextDecorations - solo line underline
                 }
             }
 
@@ -508,7 +508,7 @@ namespace A
             {
                 baseline = BaselineAlignment.Superscript;
             }
-            Setters.Add(TVC.F(WNC.R, baseline));
+            Setters.Add(TVC.F(NopiRunElement.BaselineAlignmentProperty, baseline));
         }
 
         /// <summary>
@@ -620,11 +620,11 @@ namespace A
         /// in this paragraph. With firstStyledOnly set, the search stops after the first inline
         /// that has a style, even if that style has no such setter.
         /// </summary>
-        public bool X<TElement>(YPC paragraph, DependencyProperty property, bool firstStyledOnly) where TElement : TNC
+        public bool X<TElement>(YPC paragraph, DependencyProperty property, bool firstStyledOnly) where TElement : NopiElement
         {
             VQC inlineStyle = null;
             TVC foundSetter = null;
-            foreach (WNC inline in paragraph.Inlines)
+            foreach (NopiRunElement inline in paragraph.Inlines)
             {
                 inlineStyle = inline.Style;
                 if (inlineStyle != null)
@@ -663,7 +663,7 @@ namespace A
             return null;
         }
 
-        public TVC Y<TElement>(DependencyProperty property) where TElement : TNC
+        public TVC Y<TElement>(DependencyProperty property) where TElement : NopiElement
         {
             System.Type targetType = typeof(TElement);
             foreach (TVC setter in Setters)
@@ -694,7 +694,7 @@ namespace A
             return true;
         }
 
-        public bool Z<TValue, TElement>(DependencyProperty property, ref TValue value) where TElement : TNC
+        public bool Z<TValue, TElement>(DependencyProperty property, ref TValue value) where TElement : NopiElement
         {
             TVC setter = this.Y<TElement>(property);
             if (setter == null)
@@ -781,7 +781,7 @@ namespace A
 
         public bool DB(RunFonts fonts, UVC context)
         {
-            return XPC.B(fonts, this, context);
+            return XPC.AddRunFonts(fonts, this, context);
         }
 
         public void EB(SpacingBetweenLines spacing)
@@ -794,7 +794,7 @@ namespace A
             return NXC.A(color, this, context);
         }
 
-        public void GB<TElement>(DocumentFormat.OpenXml.Wordprocessing.Shading shading, UVC context) where TElement : UNC
+        public void GB<TElement>(DocumentFormat.OpenXml.Wordprocessing.Shading shading, UVC context) where TElement : NopiTextElement
         {
             NXC.B<TElement>(shading, this, context);
         }
@@ -843,7 +843,7 @@ namespace A
             {
                 return;
             }
-            if (setter.Property.Name == UNC.J.Name)
+            if (setter.Property.Name == NopiTextElement.FontFamilyProperty.Name)
             {
                 RunFonts = source.RunFonts;
             }

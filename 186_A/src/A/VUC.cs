@@ -14,7 +14,7 @@ namespace A
 	/// Cell node in the DOM, container for text.
 	/// CT_TableCell: A:tc
 	/// </summary>
-	class VUC : TNC, VNC
+	class VUC : NopiElement, VNC
 	{
 		/// <summary>
 		/// Text, style, and column all come from this parent.
@@ -54,7 +54,7 @@ namespace A
 		/// Cells have no children; always returns null.
 		/// </summary>
 		/// <param name="xmlReader"></param>
-		public override TNC OC(JWD xmlReader)
+		public override NopiElement Clone(JWD xmlReader)
 		{
 			return null;
 		}
@@ -64,7 +64,7 @@ namespace A
 		/// Build the text run for the DOM node. 
 		/// </summary>
 		/// <returns></returns>
-		public TextRun YC(UVC cbInfo)
+		public TextRun CreateTextRun(UVC cbInfo)
 		{
 			// The run covers the whole of the parent's text, from index zero to its length.
 			return new PYC(m_Parent.Text, 0, m_Parent.Text.Length, new BUC(m_Parent.Style, cbInfo), m_Parent);

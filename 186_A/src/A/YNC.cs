@@ -14,7 +14,7 @@ namespace A
   /// Tab element for a paragraph: its width is the distance from where it starts to the next tab
   /// stop, custom or default.
   /// </summary>
-  internal class YNC : WNC
+  internal class YNC : NopiRunElement
   {
     /// <summary>
     /// Shared by every instance. It must be positive, or the stepping loops in QD and TC never end.
@@ -46,7 +46,7 @@ namespace A
       }
     }
 
-    public override int XC
+    public override int Length
     {
       get
       {
@@ -54,7 +54,7 @@ namespace A
       }
     }
 
-    public override bool ZC
+    public override bool IsLineBreak
     {
       get
       {
@@ -217,16 +217,16 @@ namespace A
       return tabPosition;
     }
 
-    public override TNC OC(JWD document)
+    public override NopiElement Clone(JWD document)
     {
       return this;
     }
 
-    public override void SC(double x, double y)
+    public override void Offset(double x, double y)
     {
     }
 
-    public override TextRun YC(UVC properties)
+    public override TextRun CreateTextRun(UVC properties)
     {
       return textRun;
     }
@@ -235,9 +235,9 @@ namespace A
     /// Sets this tab's width. For left to right, the first custom stop past start is used; then
     /// default stops are added until the same rule as QD holds.
     /// </summary>
-    public override void TC(double start, double top, double width, double tabPosition, double maxWidth, FlowDirection flowDirection, UVC properties)
+    public override void Arrange(double start, double top, double width, double tabPosition, double maxWidth, FlowDirection flowDirection, UVC properties)
     {
-      base.TC(start, top, width, tabPosition, maxWidth, flowDirection, properties);
+      base.Arrange(start, top, width, tabPosition, maxWidth, flowDirection, properties);
       if (flowDirection == FlowDirection.LeftToRight)
       {
         if (CustomTabStops != null)

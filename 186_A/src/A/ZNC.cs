@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using DocumentFormat.OpenXml.Wordprocessing;
-using UQC;
+using static Drarivan.PresentationsKnowledge.UQC;
 
 namespace A
 {

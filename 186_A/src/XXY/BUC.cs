@@ -57,7 +57,7 @@ namespace XXY
             // The run-level size key wins. The paragraph key is tried only when that key is
             // missing and the style object is exactly ParagraphProperties; GetType equality means
             // a subclass does not match.
-            if (!props.Z(UNC.K, ref this.emSize))
+            if (!props.Z(NopiTextElement.FontSizeProperty, ref this.emSize))
             {
                 if (props.OpenXmlStyle != null)
                 {
@@ -68,10 +68,10 @@ namespace XXY
                 }
             }
 
-            props.Z(WNC.R, ref this.baseline);
-            bool colorFound = props.Z(UNC.O, ref this.foreground);
+            props.Z(NopiRunElement.R, ref this.baseline);
+            bool colorFound = props.Z(NopiTextElement.ForegroundProperty, ref this.foreground);
 
-            bool decorationsFound = props.Z(WNC.S, ref this.textDecorations);
+            bool decorationsFound = props.Z(NopiRunElement.S, ref this.textDecorations);
             bool typefaceFound = false;
             // Each typeface part starts from the default typeface, so any part that props does not
             // set keeps its default when the typeface is rebuilt.
@@ -82,7 +82,7 @@ namespace XXY
 
             // Family follows the same rule as size: the run key first, the paragraph key only for
             // an exact ParagraphProperties style.
-            if (props.Z(UNC.J, ref family))
+            if (props.Z(NopiTextElement.FontFamilyProperty, ref family))
             {
                 typefaceFound = true;
             }
@@ -98,17 +98,17 @@ namespace XXY
                 }
             }
 
-            if (props.Z(UNC.L, ref stretch))
+            if (props.Z(NopiTextElement.FontStretchProperty, ref stretch))
             {
                 typefaceFound = true;
             }
 
-            if (props.Z(UNC.M, ref style))
+            if (props.Z(NopiTextElement.FontStyleProperty, ref style))
             {
                 typefaceFound = true;
             }
 
-            if (props.Z(UNC.N, ref weight))
+            if (props.Z(NopiTextElement.FontWeightProperty, ref weight))
             {
                 typefaceFound = true;
             }

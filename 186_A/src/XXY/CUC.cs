@@ -7,7 +7,7 @@ namespace XXY
     /// <summary>
     /// SVG gradient.
     /// </summary>
-    internal abstract class CUC : TNC
+    internal abstract class CUC : NopiElement
     {
         #region Protected constants
 
@@ -108,9 +108,9 @@ namespace XXY
         /// </summary>
         /// <param name="x">The new x-coordinate value of the position of the brush object.</param>
         /// <param name="y">The new y-coordinate value of the position of the brush object.</param>
-        public override void SC(double x, double y)
+        public override void Offset(double x, double y)
         {
-            base.SC(x, y);
+            base.Offset(x, y);
 
             // MC and NC are reread from the box after the base call, so they reflect the new
             // position.
@@ -123,7 +123,7 @@ namespace XXY
         /// </summary>
         /// <param name="parent">Parent XmlElement.</param>
         /// <param name="sibling">Sibling for added Element.</param>
-        public override void RC(XmlNode parent, XmlNode sibling)
+        public override void Insert(XmlNode parent, XmlNode sibling)
         {
             // A null sibling appends the element as the parent's last child.
             if (sibling != null)

@@ -77,7 +77,7 @@ namespace XXY
         /// <param name="parent">The SVG document.</param>
         /// <param name="brush">The focus radial gradient brush object.</param>
         /// <returns> New instance of <see cref="DUC"/> for &lt;radialGradient&gt; element.</returns>
-        public static DUC HE(TNC parent, RadialGradientBrush brush)
+        public static DUC HE(NopiElement parent, RadialGradientBrush brush)
         {
             // The constructor is private, so instances come only from here or from OC.
             DUC radialGradient = new DUC(parent.BindingElement.SP.CreateElement(string.Empty, JZC.B(17440), JZC.B(1060)) as VCD);
@@ -155,7 +155,7 @@ namespace XXY
         /// </summary>
         /// <param name="ownerDocument">SVG parent.</param>
         /// <returns>New instance of gradient.</returns>
-        public override TNC OC(JWD ownerDocument)
+        public override NopiElement Clone(JWD ownerDocument)
         {
             // The copy's element belongs to ownerDocument, which may differ from this instance's
             // document.

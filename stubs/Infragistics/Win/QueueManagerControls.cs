@@ -8,8 +8,12 @@ using System.Windows.Forms;
 namespace Infragistics.Win.UltraWinEditors
 {
     /// <summary>A drop-down list editor (a WinForms combo box).</summary>
-    public class UltraComboEditor : ComboBox
+    public class UltraComboEditor : ComboBox, System.ComponentModel.ISupportInitialize
     {
+        public void BeginInit() { }
+
+        public void EndInit() { }
+
         /// <summary>Drop-down (typing allowed) or drop-down list (picking only), the WinForms styles underneath.</summary>
         public new Infragistics.Win.DropDownStyle DropDownStyle
         {
@@ -44,8 +48,12 @@ namespace Infragistics.Win.UltraWinEditors
 namespace Infragistics.Win.UltraWinSchedule
 {
     /// <summary>A date picked from a drop-down calendar (a WinForms date picker).</summary>
-    public class UltraCalendarCombo : DateTimePicker
+    public class UltraCalendarCombo : DateTimePicker, System.ComponentModel.ISupportInitialize
     {
+        public void BeginInit() { }
+
+        public void EndInit() { }
+
         /// <summary>Buttons under the drop-down calendar (kept; the WinForms picker shows none).</summary>
         public System.Collections.Generic.List<CalendarCombo.DateButton> DateButtons { get; } = new System.Collections.Generic.List<CalendarCombo.DateButton>();
         public int NonAutoSizeHeight { get; set; }
@@ -88,8 +96,12 @@ namespace Infragistics.Win.UltraWinStatusBar
     public enum ViewStyle { Standard, Office2007, VisualStudio2005 }
 
     /// <summary>A status bar (a WinForms status strip).</summary>
-    public class UltraStatusBar : StatusStrip
+    public class UltraStatusBar : StatusStrip, System.ComponentModel.ISupportInitialize
     {
+        public void BeginInit() { }
+
+        public void EndInit() { }
+
         public ViewStyle ViewStyle { get; set; }
     }
 }

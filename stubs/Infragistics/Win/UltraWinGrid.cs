@@ -812,14 +812,17 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance Appearance { get => appearance ?? (appearance = new Appearance()); set => appearance = value; }
         internal bool HasAppearance => appearance != null;
 
-        /// <summary>The cell's value; setting it raises the grid's BeforeCellUpdate (which may cancel) and AfterCellUpdate.</summary>
+        /// <summary>
+        /// The cell's value (a filter row's cell holds its filter text, bound to no list object); setting it raises
+        /// the grid's BeforeCellUpdate (which may cancel) and AfterCellUpdate.
+        /// </summary>
         public object Value
         {
-            get => Column.IsBound ? Row.Band.Binding.GetValue(Row.ListObject, Column.Key) : unboundValue;
+            get => Column.IsBound && !Row.IsFilterRow ? Row.Band.Binding.GetValue(Row.ListObject, Column.Key) : unboundValue;
             set
             {
                 if (!Row.Grid.OnBeforeCellUpdate(this, value)) return;
-                if (Column.IsBound) Row.Band.Binding.SetValue(Row.ListObject, Column.Key, value);
+                if (Column.IsBound && !Row.IsFilterRow) Row.Band.Binding.SetValue(Row.ListObject, Column.Key, value);
                 else unboundValue = value;
                 Row.Grid.Invalidate();
                 Row.Grid.OnAfterCellUpdate(this);

@@ -22,7 +22,7 @@ namespace Drarivan.ImageGearFormats
             Formula.D(JZC.B(1568), JZC.B(5704));
         }
 
-        protected override System.Collections.Generic.ICollection<SNC> GeneratePaths(System.Collections.Generic.ICollection<TNC> sourceContours)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> GeneratePaths(System.Collections.Generic.ICollection<NopiElement> sourceContours)
         {
             // The guides are defined again on every GeneratePaths call, so the current adjust
             // values and size are used each time the path is built.
@@ -68,10 +68,10 @@ namespace Drarivan.ImageGearFormats
             hLine0.QC();
 
             // Shape pieces in order from back to front.
-            SNC classic = new SNC(hLine0, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+            NopiPathItem classic = new NopiPathItem(hLine0, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
 
             // The single piece is both filled and stroked.
-            System.Collections.Generic.List<SNC> shapes = new System.Collections.Generic.List<SNC>(1);
+            System.Collections.Generic.List<NopiPathItem> shapes = new System.Collections.Generic.List<NopiPathItem>(1);
             shapes.Add(classic);
 
             return shapes;

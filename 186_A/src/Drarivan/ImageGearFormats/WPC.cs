@@ -22,7 +22,7 @@ namespace Drarivan.ImageGearFormats
             Formula.D(JZC.B(1577), JZC.B(1549));
         }
 
-        protected override System.Collections.Generic.ICollection<SNC> GeneratePaths(System.Collections.Generic.ICollection<TNC> sourceContours)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> GeneratePaths(System.Collections.Generic.ICollection<NopiElement> sourceContours)
         {
             // These guides differ from the right-pointing arrow only where the curve and the head
             // are mirrored; the other entries must stay in step with it.
@@ -132,14 +132,14 @@ namespace Drarivan.ImageGearFormats
             vLine2.QC();
 
             // Shape pieces in order from back to front.
-            SNC decoration1 = new SNC(vLine0, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+            NopiPathItem decoration1 = new NopiPathItem(vLine0, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
             // Must come after decoration1 so that the darkened band covers the body where they
             // overlap.
-            SNC decoration2 = new SNC(vLine1, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.DarkenLess);
-            SNC classic = new SNC(vLine2, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.None); // Shouldn't have filled in it to allow the stroke on the top of the shape.
+            NopiPathItem decoration2 = new NopiPathItem(vLine1, false, DocumentFormat.OpenXml.Drawing.PathFillModeValues.DarkenLess);
+            NopiPathItem classic = new NopiPathItem(vLine2, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.None); // Shouldn't have filled in it to allow the stroke on the top of the shape.
 
             // Back-to-front drawing order; the outline goes last.
-            System.Collections.Generic.List<SNC> shapes = new System.Collections.Generic.List<SNC>(3);
+            System.Collections.Generic.List<NopiPathItem> shapes = new System.Collections.Generic.List<NopiPathItem>(3);
             shapes.Add(decoration1);
             shapes.Add(decoration2);
             shapes.Add(classic);

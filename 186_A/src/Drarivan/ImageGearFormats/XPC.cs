@@ -93,7 +93,7 @@ namespace Drarivan.ImageGearFormats
                 {
                     // The setter is added before RunFonts is recorded, so if the converter throws,
                     // styleInfo is left unchanged.
-                    styleInfo.Setters.Add((System.Windows.SetterBase)TVC.F(UNC.J, new System.Windows.Media.FontFamilyConverter().ConvertFromInvariantString(fontString)));
+                    styleInfo.Setters.Add((System.Windows.SetterBase)TVC.F(NopiTextElement.FontFamilyProperty, new System.Windows.Media.FontFamilyConverter().ConvertFromInvariantString(fontString)));
                     styleInfo.RunFonts = runFonts;
                     return true;
                 }
@@ -272,7 +272,7 @@ namespace Drarivan.ImageGearFormats
             {
                 // If the converter throws, RunFonts on the result is not replaced, so it does not
                 // describe fonts that were never applied.
-                resultStyleInfo.Setters.Add((System.Windows.SetterBase)TVC.F(UNC.J, new System.Windows.Media.FontFamilyConverter().ConvertFromInvariantString(result)));
+                resultStyleInfo.Setters.Add((System.Windows.SetterBase)TVC.F(NopiTextElement.FontFamilyProperty, new System.Windows.Media.FontFamilyConverter().ConvertFromInvariantString(result)));
                 resultStyleInfo.RunFonts = newRunFonts;
             }
             catch (NotSupportedException)

@@ -25,8 +25,8 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
             Formula.SetFormula("adj2", "val 11764");
         }
 
-        protected override System.Collections.Generic.ICollection<SNC> NativePathList(
-            System.Collections.Generic.ICollection<TNC> pathList)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> NativePathList(
+            System.Collections.Generic.ICollection<NopiElement> pathList)
         {
             // Half the width and half the height; the other guides are fractions of hd2, for
             // example 9018/10000 of hd2.
@@ -82,9 +82,9 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
             nativeControl.Complete();
             nativeControl.Flush();
 
-            SNC path = new SNC(nativeControl, true, (DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm));
+            NopiPathItem path = new NopiPathItem(nativeControl, true, (DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm));
 
-            List<SNC> List = new List<SNC>(1);
+            List<NopiPathItem> List = new List<NopiPathItem>(1);
             List.Add(path);
             return List;
         }

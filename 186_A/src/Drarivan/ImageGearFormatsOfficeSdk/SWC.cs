@@ -27,8 +27,8 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                                "val 11736");
         }
 
-        protected override System.Collections.Generic.ICollection<SNC> NativePathList(
-            System.Collections.Generic.ICollection<TNC> pathList)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> NativePathList(
+            System.Collections.Generic.ICollection<NopiElement> pathList)
         {
             Formula.SetFormula("wd3",
                                "*/ w 1 3");
@@ -85,9 +85,9 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
             nativeControl.Flush();
 
             // This shape possesses only 1 path
-            SNC path = new SNC(nativeControl, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
+            NopiPathItem path = new NopiPathItem(nativeControl, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);
 
-            List<SNC> List = new List<SNC>(1);
+            List<NopiPathItem> List = new List<NopiPathItem>(1);
             List.Add(path);
             return List;
         }

@@ -66,7 +66,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
 
         #region Protected Methods ..................................................................
 
-        protected override ICollection<SNC> NativePathList(ICollection<TNC> pathList)
+        protected override ICollection<NopiPathItem> NativePathList(ICollection<NopiElement> pathList)
         {
 
             if (shapePathList == null)
@@ -104,7 +104,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 }
             }
 
-            List<SNC> list = new List<SNC>(2);
+            List<NopiPathItem> list = new List<NopiPathItem>(2);
 
             foreach (OpenXmlElement element in shapePathList.Elements())
             {
@@ -122,7 +122,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
 
                     GVC NativePath = CreateNativePath(p);
 
-                    SNC snc = new SNC(NativePath, (p.Stroke != null) ? p.Stroke.Value : true,
+                    NopiPathItem snc = new NopiPathItem(NativePath, (p.Stroke != null) ? p.Stroke.Value : true,
                             (p.Fill != null) ? p.Fill.Value : PathFillModeValues.Norm);
 
                     list.Add(snc);

@@ -486,7 +486,7 @@ namespace Drarivan.PresentationKnowledge
         /// <summary>
         /// Sets minimum or maximum size of element
         /// </summary>
-        public void MinMaxText(LTC element, PSC constrained)
+        public void MinMaxText(LTC element, KRC constrained)
         {
             // In the empty case this variable holds the placeholder line height rather than a
             // multiplier.

@@ -549,7 +549,7 @@ namespace IGCore.IO
 
 		public void AB(Border stiloCelda, XVC colorBackgroundParent, ZWC resource)
 		{
-			EOC.L(stiloCelda, this, colorBackgroundParent, resource);
+			EOC.AddToStyle(stiloCelda, this, colorBackgroundParent, resource);
 		}
 
 		public void BB(NumberingFormat stiloCelda, ZWC resource)

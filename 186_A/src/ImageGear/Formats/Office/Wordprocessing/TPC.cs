@@ -31,7 +31,7 @@ namespace ImageGear.Formats.Office.Wordprocessing
             Formula.D(JZC.B(1568), JZC.B(6873));
         }
 
-        protected override ICollection<SNC> T(ICollection<TNC> guides)
+        protected override ICollection<NopiPathItem> T(ICollection<NopiElement> guides)
         {
             Formula.D(JZC.B(6892), JZC.B(5723));
             Formula.D(JZC.B(6903), JZC.B(6914));
@@ -111,8 +111,8 @@ namespace ImageGear.Formats.Office.Wordprocessing
             Boolean transformed = path.GF(ShapeTransform);
             path.FF();
             path.QC();
-            SNC shapePath = new SNC(path, true, PathFillModeValues.Norm);
-            List<SNC> paths = new List<SNC>(1);
+            NopiPathItem shapePath = new NopiPathItem(path, true, PathFillModeValues.Norm);
+            List<NopiPathItem> paths = new List<NopiPathItem>(1);
             paths.Add(shapePath);
             return paths;
         } // TPC.T().

@@ -666,8 +666,8 @@ namespace Leadtools.Formats.Internal.Nopi
          set { position = value; }
       }
 
-      private LXC m_metrics;
-      public LXC Metrics
+      private GQC m_metrics;
+      public GQC Metrics
       {
          get { return m_metrics; }
          set { m_metrics = value; }

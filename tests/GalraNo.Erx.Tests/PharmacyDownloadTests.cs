@@ -1,0 +1,79 @@
+using System;
+using GalraNo.Core;
+using GalraNo.Data;
+using GalraNo.GaldaRel.Data;
+using GalraNo.SureScripts.Plugins.PharmacyDownload;
+using Xunit;
+
+namespace GalraNo.Erx.Tests
+{
+    /// <summary>
+    /// 078's pharmacy-download queue processor as the 095 host runs a plug-in: made on the data source
+    /// for this machine's instance, its settings read from surescripts_config, and one poll through the
+    /// host's PollNow, which downloads the directory from the network's stand-in and records the run.
+    /// </summary>
+    public class PharmacyDownloadTests : IClassFixture<NetworkServer>, IDisposable
+    {
+        private const string Dsn = "Interface58UD2";
+        private const string User = "testuser";
+        private const string Password = "<password>";
+
+        private readonly NetworkServer m_Server;
+
+        public PharmacyDownloadTests(NetworkServer server)
+        {
+            m_Server = server;
+            Clean();
+            Exec("INSERT INTO nextmd_db_version (version_number) VALUES ('5.8.0.51')");
+            Config("SITE_ID", "ERXTST-SITE");
+            Config("SS_MSG_EXPORT_URL", m_Server.Url);
+            Config("ENABLE_AUTO_PHARMACY_DOWNLOAD", "True");
+            // The host's switch for this machine (configuration_options, read after surescripts_config),
+            // saved under the plug-in's name (blank: its resource strings are placeholders).
+            Exec("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES ('', @instance, 'ENABLED', 'True')",
+                new SmartParam("@instance", Environment.MachineName));
+        }
+
+        public void Dispose()
+        {
+            Clean();
+        }
+
+        private static void Exec(string sql, params SmartParam[] parms)
+        {
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.Erx.Tests"), Dsn, User, Password))
+                db.ExecuteNonQuery(sql, parms);
+        }
+
+        private static void Config(string id, string value)
+        {
+            Exec("INSERT INTO surescripts_config (config_id, config_value) VALUES (@id, @value)", new SmartParam("@id", id), new SmartParam("@value", value));
+        }
+
+        private static void Clean()
+        {
+            Exec("DELETE FROM nextmd_db_version WHERE version_number = '5.8.0.51'");
+            Exec("DELETE FROM surescripts_config WHERE config_id IN ('SITE_ID', 'SS_MSG_EXPORT_URL', 'ENABLE_AUTO_PHARMACY_DOWNLOAD')");
+            Exec("DELETE FROM configuration_options WHERE app_name = '' AND instance_name = @instance", new SmartParam("@instance", Environment.MachineName));
+        }
+
+        // The stand-in's directory is empty, and the merge then stops inside the processor (it drops the
+        // row_timestamp column that db/265's erx_pharmacy_mstr does not have; the error is logged and
+        // handled there), so the run is seen by the host's events and its recorded last run time.
+        [Fact]
+        public void PollDownloadsThePharmacyDirectoryAndRecordsTheRun()
+        {
+            var said = new System.Collections.Generic.List<string>();
+            using (var queue = new SureScriptsPharmacyDownloadQueue(new OdbcDataSource(Dsn, User, Password), Environment.MachineName))
+            {
+                queue.OnEvent += m => said.Add(((GalraNo.GaldaRel.Messages.QueueProcessorNotificationMessageBase)m).Message);
+                Assert.Equal(string.Empty, queue.PollNow(true));
+            }
+            Assert.Equal(new[] { "Starting Queue Processing ", "Finished Queue Processing " }, said);
+
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.Erx.Tests"), Dsn, User, Password))
+                Assert.Equal(1m, db.ExecuteScalar("SELECT count(*) FROM configuration_options WHERE app_name = '' AND instance_name = @instance AND key_name = 'Last Run Time'",
+                    new SmartParam("@instance", Environment.MachineName)));
+        }
+    }
+}
