@@ -2,8 +2,8 @@
 // the file uses and no part holds: the format's identity in the format list, the fields the header
 // records give (size from rpelcnt, orientation from rorient, resolution from rdens), the 128-byte
 // records of the header block, the record name table's entries, and the writing of a page. A CALS
-// page is CCITT Group 4 coded; the Group 4 encoder is the common-formats part's (187, App.Core), which
-// does not build, so writing stops there with an error.
+// page is CCITT Group 4 coded (187's encoder would code it: CcittPageEncoder), after its 2048-byte header
+// block; the writing of that block is not in the files, so writing stops there with an error.
 using ImageGear.Core;
 using ImageGear.Formats;
 
@@ -27,7 +27,7 @@ namespace ImageFormats
             {
                 if (savingParams == null)
                     ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.");
-                ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 4 encoder that this writer calls is not in the files (187's encoder codes TIFF strips only).");
+                ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CALS header block writer that this writer calls is not in the files.");
             }
         }
 

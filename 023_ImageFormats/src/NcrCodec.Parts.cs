@@ -5,8 +5,7 @@
 // the header fields in the page's metadata tree and the error source number (new values); the 4-bit
 // row unpacking; the page's palette for the stored depth (a grey ramp, as the 1-bit reader's
 // inversion by PMI implies: 0 black, the highest value white); and WritePage. An NCR page is written
-// as CCITT Group 4; the encoder is the common-formats part's (187, App.Core), which does not build, so
-// writing stops after the header with an error.
+// as CCITT Group 4, by the common-formats part's (187, App.Core) encoder (CcittPageEncoder).
 namespace ImageFormats
 {
     using ImageGear.Core;
@@ -32,7 +31,8 @@ namespace ImageFormats
                     ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.", (int)ImGearErrorSource.NCRCodec, (int)compression);
                 stream.ByteOrder = IGByteOrder.LITTLE_ENDIAN;
                 SavePage(page, stream, (NcrSaveOptions)frmtOptions, savingParams, compression);
-                ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 4 encoder that this writer calls is not in the files (187's encoder codes TIFF strips only).");
+                // Coded for the reader of the header SavePage wrote: fill order 1, inverted where PMI is 0.
+                CcittPageEncoder.Encode(stream, page, savingParams, App.Core.TiffCodec.TiffGroup34Types.G4, page.DIB.Palette[0].Red != 0);
             }
         }
 

@@ -488,8 +488,8 @@ namespace ImageFormats
             stream.WriteBytes(headerInfo.AuthMID);
             stream.WriteBytes(headerInfo.AuthDate);
             stream.WriteDouble(headerInfo.AuthMAC);
-            // Skips four bytes after AuthMAC; DataSize is never written.
-            stream.Seek(4, IGSeekOrigin.CURRENT);
+            // Skips DataSize (a double, as DecodeHeader reads it); it is never written.
+            stream.Seek(8, IGSeekOrigin.CURRENT);
             stream.WriteInt16(headerInfo.RealBpp);
             stream.WriteInt16(headerInfo.StoreBpp);
             stream.WriteUInt16(headerInfo.RealWidth);

@@ -1,8 +1,7 @@
 // Written for the build from its callers (RasterFileFormat.cs): the halves of RasterFileFormat (the BTR
 // format) that the file uses and no part holds: the format's identity in the format list, the
 // 128-byte header's fields in the order DecodeHeader reads them, and the two CCITT Group 3 encoders
-// that WritePage calls. The encoders are the common-formats part's (187, App.Core), which does not
-// build; writing stops there with an error.
+// that WritePage calls: the common-formats part's (187, App.Core) encoders (CcittPageEncoder).
 using ImageGear.Core;
 using ImageGear.Formats;
 
@@ -46,12 +45,12 @@ namespace ImageFormats
 
 		private void EncodeG31d(EndianStream stream, ImGearRasterPage page, ConversionResult prepareParam)
 		{
-			ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 3 one-dimensional encoder that this writer calls is not in the files (187's encoder codes TIFF strips only).");
+			CcittPageEncoder.Encode(stream, page, prepareParam, App.Core.TiffCodec.TiffGroup34Types.G3, false);
 		}
 
 		private void EncodeG32d(EndianStream stream, ImGearRasterPage page, ConversionResult prepareParam)
 		{
-			ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CCITT Group 3 two-dimensional encoder that this writer calls is not in the files (187's encoder codes TIFF strips only).");
+			CcittPageEncoder.Encode(stream, page, prepareParam, App.Core.TiffCodec.TiffGroup34Types.G32D, false);
 		}
 	}
 }

@@ -84,6 +84,28 @@ namespace ImageGear.Formats3.Tests
             Call(format, "DecodePixels", page, stream, header);
         }
 
+        // What the core's page writer does: the format writes the page to a new stream (little-endian
+        // to start, as the core opens it); the bytes written.
+        internal static byte[] Write(IImGearFormat format, ImGearRasterPage page, ImGearCompressions compression)
+        {
+            var bytes = new System.IO.MemoryStream();
+            Type order = Core.GetType("ImageGear.Core.IGByteOrder");
+            object stream = EndianStream.GetMethod("WrapStreamWithOrder", Any)
+                .Invoke(null, new object[] { bytes, Enum.ToObject(order, 0), false });
+            Call(format, "WritePage", page, stream, 0, compression, ImGearSavingModes.OVERWRITE, new ImGearSaveOptions(), Call(format, "GetOptions"));
+            Call(stream, "Flush");
+            return bytes.ToArray();
+        }
+
+        // Sets the rows of a one-bit page from run lists (the core's run rows: the entry count, the ends of
+        // the runs beginning with a set-bit run, the width three times).
+        internal static void SetRuns(ImGearRasterPage page, Func<int, int[]> row)
+        {
+            var rows = (int[][])page.DIB.GetType().GetField("RowRuns", Any).GetValue(page.DIB);
+            for (int y = 0; y < rows.Length; y++)
+                rows[y] = row(y);
+        }
+
         // The page header the format reads from its file: the page it would create.
         internal static object Header(IImGearFormat format, byte[] bytes)
         {
