@@ -17,6 +17,7 @@ namespace GalraNo.Data
         private readonly SmartParam[] m_Parameters;
         private readonly Concurrency m_Concurrency;
         private DataTable m_Table;
+        private readonly List<string> m_Queried = new List<string>();
 
         public SmartDataTable(string commandText, DatabaseClient client, params SmartParam[] parameters)
             : this(commandText, client, Concurrency.LastCallWins, parameters)
@@ -45,6 +46,8 @@ namespace GalraNo.Data
                     adapter.MissingSchemaAction = MissingSchemaAction.AddWithKey;
                 cmd.Run(() => adapter.Fill(m_Table));
             }
+            foreach (DataColumn c in m_Table.Columns)
+                m_Queried.Add(c.ColumnName);
         }
 
         /// <summary>The client that Update (and GetDate values) use.</summary>
@@ -129,7 +132,8 @@ namespace GalraNo.Data
             DatabaseClient client = DatabaseClient;
             if (client == null || !client.IsConnected)
                 throw new SmartDBException("The table has no open DatabaseClient to update through.");
-            using (DBCommand select = client.CreateDBCommand(m_CommandText, m_Parameters))
+            string held = HeldColumnsCommandText(client);
+            using (DBCommand select = held == null ? client.CreateDBCommand(m_CommandText, m_Parameters) : client.CreateDBCommand(held))
             {
                 DbDataAdapter adapter = ProviderFactory.CreateDataAdapter(client.DBDriverType);
                 ((IDbDataAdapter)adapter).SelectCommand = select.Command;
@@ -154,6 +158,33 @@ namespace GalraNo.Data
                     });
                 }
             }
+        }
+
+        /// <summary>
+        /// Where the caller dropped some of the queried columns from the rows in memory (as a row-version column
+        /// that is never written), a select of the held columns of the query's table, for the statements to be
+        /// built from; else null.
+        /// </summary>
+        private string HeldColumnsCommandText(DatabaseClient client)
+        {
+            if (m_Queried.TrueForAll(m_Table.Columns.Contains))
+                return null;
+            DataTable schema;
+            using (DBCommand cmd = client.CreateDBCommand(m_CommandText, m_Parameters))
+            using (IDataReader reader = cmd.Run(() => cmd.ExecuteReader(CommandBehavior.SchemaOnly | CommandBehavior.KeyInfo)))
+                schema = reader.GetSchemaTable();
+            var held = new List<string>();
+            string table = null;
+            foreach (DataRow c in schema.Rows)
+            {
+                string name = c["ColumnName"].ToString();
+                if (!m_Table.Columns.Contains(name))
+                    continue;
+                held.Add(name);
+                if (string.IsNullOrEmpty(table) && schema.Columns.Contains("BaseTableName"))
+                    table = c["BaseTableName"] as string;
+            }
+            return string.IsNullOrEmpty(table) ? null : "SELECT " + string.Join(", ", held) + " FROM " + table;
         }
 
         internal DateTime ServerNow()

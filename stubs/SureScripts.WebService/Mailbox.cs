@@ -1,9 +1,12 @@
 // Stand-in for the e-prescribing network's message relay, as the queue processors (078) call it: every
 // message a site uploads is kept (while the server runs) and offered to the other sites when they download;
-// a site's status answer (UpdateStatus) takes the message out of its downloads.
+// a site's status answer (UpdateStatus) takes the message out of its downloads. The pharmacy directory it
+// holds is the table in pharmacies.xml in the site's folder (a DataTable written with its schema), if any.
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.IO;
+using System.Web;
 using System.Web.Services;
 
 namespace SureScripts.WebService
@@ -126,11 +129,15 @@ namespace SureScripts.WebService
             return Mailbox.SetStatus(SiteID, MessageID, Status);
         }
 
-        /// <summary>No pharmacy directory is kept: an empty table.</summary>
+        /// <summary>The pharmacy directory the network holds (pharmacies.xml in the site's folder); empty without one.</summary>
         [WebMethod]
         public DataTable GetPharmacyDownload(string SiteID, string ZipCodes, string NCPDPIds)
         {
-            return new DataTable("pharmacies");
+            var t = new DataTable("pharmacies");
+            string file = Path.Combine(HttpRuntime.AppDomainAppPath, "pharmacies.xml");
+            if (File.Exists(file))
+                t.ReadXml(file);
+            return t;
         }
 
         [WebMethod]

@@ -1,4 +1,6 @@
 using System;
+using System.Data;
+using System.IO;
 using GalraNo.Core;
 using GalraNo.Data;
 using GalraNo.GaldaRel.Data;
@@ -10,7 +12,8 @@ namespace GalraNo.Erx.Tests
     /// <summary>
     /// 078's pharmacy-download queue processor as the 095 host runs a plug-in: made on the data source
     /// for this machine's instance, its settings read from surescripts_config, and one poll through the
-    /// host's PollNow, which downloads the directory from the network's stand-in and records the run.
+    /// host's PollNow, which downloads the directory from the network's stand-in, merges it into
+    /// erx_pharmacy_mstr and records the run.
     /// </summary>
     public class PharmacyDownloadTests : IClassFixture<NetworkServer>, IDisposable
     {
@@ -19,6 +22,9 @@ namespace GalraNo.Erx.Tests
         private const string Password = "<password>";
 
         private readonly NetworkServer m_Server;
+
+        // The directory the stand-in holds (its site folder's pharmacies.xml).
+        private static readonly string PharmacyFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "SureScripts.WebService", "pharmacies.xml");
 
         public PharmacyDownloadTests(NetworkServer server)
         {
@@ -55,25 +61,42 @@ namespace GalraNo.Erx.Tests
             Exec("DELETE FROM nextmd_db_version WHERE version_number = '5.8.0.51'");
             Exec("DELETE FROM surescripts_config WHERE config_id IN ('SITE_ID', 'SS_MSG_EXPORT_URL', 'ENABLE_AUTO_PHARMACY_DOWNLOAD')");
             Exec("DELETE FROM configuration_options WHERE app_name = '' AND instance_name = @instance", new SmartParam("@instance", Environment.MachineName));
+            Exec("DELETE FROM erx_pharmacy_mstr WHERE ncpdp_id = @ncpdp", new SmartParam("@ncpdp", "9900001"));
+            File.Delete(PharmacyFile);
         }
 
-        // The stand-in's directory is empty, and the merge then stops inside the processor (it drops the
-        // row_timestamp column that db/265's erx_pharmacy_mstr does not have; the error is logged and
-        // handled there), so the run is seen by the host's events and its recorded last run time.
+        // One pharmacy in the network's directory: the poll merges it into erx_pharmacy_mstr, and the net growth
+        // of one is reported as one completed transaction.
         [Fact]
-        public void PollDownloadsThePharmacyDirectoryAndRecordsTheRun()
+        public void PollMergesTheDownloadedPharmacyDirectoryAndRecordsTheRun()
         {
+            var pharmacies = new DataTable("pharmacies");
+            pharmacies.Columns.Add("ncpdp_id");
+            pharmacies.Columns.Add("name");
+            pharmacies.Columns.Add("fax");
+            pharmacies.Columns.Add("surescripts_enroll_date", typeof(DateTime));
+            pharmacies.Columns.Add("surescripts_unenroll_date", typeof(DateTime));
+            pharmacies.Rows.Add("9900001", "ERXTST Pharmacy", "5551230000", DateTime.Today.AddYears(-1), DateTime.Today.AddYears(1));
+            pharmacies.WriteXml(PharmacyFile, XmlWriteMode.WriteSchema);
+
             var said = new System.Collections.Generic.List<string>();
             using (var queue = new SureScriptsPharmacyDownloadQueue(new OdbcDataSource(Dsn, User, Password), Environment.MachineName))
             {
                 queue.OnEvent += m => said.Add(((GalraNo.GaldaRel.Messages.QueueProcessorNotificationMessageBase)m).Message);
                 Assert.Equal(string.Empty, queue.PollNow(true));
             }
-            Assert.Equal(new[] { "Starting Queue Processing ", "Finished Queue Processing " }, said);
+            Assert.Equal(new[] { "Starting Queue Processing ", "Transaction Complete", "Finished Queue Processing " }, said);
 
             using (var db = new DatabaseClient(new InstanceMgr("GalraNo.Erx.Tests"), Dsn, User, Password))
+            {
                 Assert.Equal(1m, db.ExecuteScalar("SELECT count(*) FROM configuration_options WHERE app_name = '' AND instance_name = @instance AND key_name = 'Last Run Time'",
                     new SmartParam("@instance", Environment.MachineName)));
+                using (var merged = new SmartDataTable("SELECT name FROM erx_pharmacy_mstr WHERE ncpdp_id = @ncpdp", db, true, new SmartParam("@ncpdp", "9900001")))
+                {
+                    Assert.Equal(1, merged.Count);
+                    Assert.Equal("ERXTST Pharmacy", merged[0]["name"].GetString());
+                }
+            }
         }
     }
 }
