@@ -465,7 +465,7 @@ namespace A
 				System.Windows.TextAlignment justification = this.context.Defaults.Justification;
 				DocumentFormat.OpenXml.Wordprocessing.LineSpacingRuleValues lineSpacingRule = this.context.Defaults.LineSpacingRule;
 				DocumentFormat.OpenXml.Wordprocessing.VerticalTextAlignmentValues verticalAlignment = DocumentFormat.OpenXml.Wordprocessing.VerticalTextAlignmentValues.Baseline;
-				List<CXC.BXC> tabs = null;
+				List<YNC.XNC> tabs = null;
 				double lineSpacing = 0.0;
 				double lineStart = isLeftToRight ? paragraph.BoundingBox.F : (paragraph.BoundingBox.F + width);
 				double lineTop = paragraph.BoundingBox.G;

@@ -60,7 +60,7 @@ namespace A
             set { paragraphSpacing = value; }
         }
 
-        public List<CXC.BXC> ParagraphTabs
+        public List<YNC.XNC> ParagraphTabs
         {
             get { return paragraphTabs; }
             private set { paragraphTabs = value; }
@@ -304,7 +304,7 @@ namespace A
             copy.RunFonts = RunFonts;
             copy.ParagraphSpacing = ParagraphSpacing;
             copy.ParagraphTabs =
-                (ParagraphTabs != null) ? new List<CXC.BXC>(ParagraphTabs) : null;
+                (ParagraphTabs != null) ? new List<YNC.XNC>(ParagraphTabs) : null;
             copy.IsContextualSpacing = IsContextualSpacing;
             copy.NumberingStyle = NumberingStyle;
             copy.Id = Id;
@@ -746,7 +746,7 @@ namespace A
         private NVC basedOn;
         private W.RunFonts runFonts;
         private W.SpacingBetweenLines paragraphSpacing;
-        private List<CXC.BXC> paragraphTabs;
+        private List<YNC.XNC> paragraphTabs;
         private bool isContextualSpacing;
         private EXC numberingStyle;
         private string id;

@@ -10,7 +10,6 @@ using System.Windows.Media.TextFormatting;
 using DPX = DocumentFormat.OpenXml.Presentation;
 using A;
 using System.Diagnostics.CodeAnalysis;
-using ImGearPresentation;
 
 
 namespace A

@@ -3,7 +3,6 @@ using System.Linq;
 using System.Xml;
 using A;
 using DocumentFormat.OpenXml.Drawing;
-using ImGearPresentation;
 using System.Windows.Media.TextFormatting;
 using System.Diagnostics.CodeAnalysis;
 

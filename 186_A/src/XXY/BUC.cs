@@ -26,7 +26,7 @@ namespace XXY
 
         private Typeface typeface;
 
-        private VOC typographyProperties;
+        private RTC typographyProperties;
 
         #endregion
 
@@ -122,7 +122,7 @@ namespace XXY
 
             // The typography object is kept only when X reports something found; otherwise the
             // field stays null and the getter falls back to the base value.
-            VOC typographyProps = new VOC();
+            RTC typographyProps = new RTC();
             bool typographyPropsFound = typographyProps.X(props);
             if (typographyPropsFound)
             {

@@ -14,17 +14,17 @@ namespace Drarivan.ImageGearFormats
 
         #region Protected Methods
 
-        protected override void DefineFormulas()
+        protected override void U()
         {
-            // These are the adjust defaults; GeneratePaths reads them through the guide formulas
+            // These are the adjust defaults; T reads them through the guide formulas
             // below.
             Formula.D(JZC.B(1540), JZC.B(5704));
             Formula.D(JZC.B(1568), JZC.B(5704));
         }
 
-        protected override System.Collections.Generic.ICollection<NopiPathItem> GeneratePaths(System.Collections.Generic.ICollection<NopiElement> sourceContours)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> T(System.Collections.Generic.ICollection<NopiElement> sourceContours)
         {
-            // The guides are defined again on every GeneratePaths call, so the current adjust
+            // The guides are defined again on every T call, so the current adjust
             // values and size are used each time the path is built.
             Formula.D(JZC.B(7944), JZC.B(7959));
             Formula.D(JZC.B(1586), JZC.B(7988));

@@ -14,7 +14,7 @@ namespace Drarivan.ImageGearFormats
 
         #region Protected Methods
 
-        protected override void DefineFormulas()
+        protected override void U()
         {
             // Three adjust values with defaults; the first and third share the same default.
             Formula.D(JZC.B(1540), JZC.B(1549));
@@ -22,7 +22,7 @@ namespace Drarivan.ImageGearFormats
             Formula.D(JZC.B(1577), JZC.B(1549));
         }
 
-        protected override System.Collections.Generic.ICollection<NopiPathItem> GeneratePaths(System.Collections.Generic.ICollection<NopiElement> sourceContours)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> T(System.Collections.Generic.ICollection<NopiElement> sourceContours)
         {
             // The guides are redefined on each call so that the current size and adjust values are
             // used; they match the left-pointing arrow except for a few entries.

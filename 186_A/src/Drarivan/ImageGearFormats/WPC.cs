@@ -14,7 +14,7 @@ namespace Drarivan.ImageGearFormats
 
         #region Protected Methods
 
-        protected override void DefineFormulas()
+        protected override void U()
         {
             // The same three adjust defaults as the right-pointing arrow.
             Formula.D(JZC.B(1540), JZC.B(1549));
@@ -22,7 +22,7 @@ namespace Drarivan.ImageGearFormats
             Formula.D(JZC.B(1577), JZC.B(1549));
         }
 
-        protected override System.Collections.Generic.ICollection<NopiPathItem> GeneratePaths(System.Collections.Generic.ICollection<NopiElement> sourceContours)
+        protected override System.Collections.Generic.ICollection<NopiPathItem> T(System.Collections.Generic.ICollection<NopiElement> sourceContours)
         {
             // These guides differ from the right-pointing arrow only where the curve and the head
             // are mirrored; the other entries must stay in step with it.

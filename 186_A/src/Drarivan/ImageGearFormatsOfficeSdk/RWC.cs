@@ -19,32 +19,32 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
         /// <summary>
         /// Default adjust values, in thousandths of a percent as used by shape guides.
         /// </summary>
-        protected override void SetDefinedFormulas()
+        protected override void U()
         {
-            Formula.SetFormula("adj1", "val 25000");
-            Formula.SetFormula("adj2", "val 11764");
+            Formula.D("adj1", "val 25000");
+            Formula.D("adj2", "val 11764");
         }
 
-        protected override System.Collections.Generic.ICollection<NopiPathItem> NativePathList(
+        protected override System.Collections.Generic.ICollection<NopiPathItem> T(
             System.Collections.Generic.ICollection<NopiElement> pathList)
         {
             // Half the width and half the height; the other guides are fractions of hd2, for
             // example 9018/10000 of hd2.
-            Formula.SetFormula("wd2", "*/ w 1 2");
-            Formula.SetFormula("hd2", "*/ h 1 2");
-            Formula.SetFormula("_x00034", "*/ hd2 9018 10000");
-            Formula.SetFormula("_x00031", "*/ hd2 4140 10000");
-            Formula.SetFormula("_x00032", "*/ hd2 5858 10000");
-            Formula.SetFormula("_x00033", "*/ hd2 7062 10000");
-            Formula.SetFormula("_x00035", "+- hd2 _x00032 _x00031");
-            Formula.SetFormula("_x00036", "+- hd2 _x00031 _x00033");
-            Formula.SetFormula("_x00037", "*/ wd2 adj1 30000");
-            Formula.SetFormula("_x00038", "*/ wd2 adj2 30000");
+            Formula.D("wd2", "*/ w 1 2");
+            Formula.D("hd2", "*/ h 1 2");
+            Formula.D("_x00034", "*/ hd2 9018 10000");
+            Formula.D("_x00031", "*/ hd2 4140 10000");
+            Formula.D("_x00032", "*/ hd2 5858 10000");
+            Formula.D("_x00033", "*/ hd2 7062 10000");
+            Formula.D("_x00035", "+- hd2 _x00032 _x00031");
+            Formula.D("_x00036", "+- hd2 _x00031 _x00033");
+            Formula.D("_x00037", "*/ wd2 adj1 30000");
+            Formula.D("_x00038", "*/ wd2 adj2 30000");
             // Example: with w 300 and the default adj2 11764, wd2 is 150 and _x00038 is
             // 150*11764/30000, about 58.8, so this is about 91.2.
-            Formula.SetFormula("_x0003Left", "wd2 - _x00038");
-            Formula.SetFormula("_x0003Right", "_x00038 + wd2");
-            Formula.SetFormula("_x0003Bottom", "hd2 + _x00031");
+            Formula.D("_x0003Left", "wd2 - _x00038");
+            Formula.D("_x0003Right", "_x00038 + wd2");
+            Formula.D("_x0003Bottom", "hd2 + _x00031");
 
             double Left = GetX("l");
             double Right = GetX("r");
@@ -60,9 +60,9 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
             double _x00031X = GetX("_x00031");
 
             // Used to scale the binding element
-            BE.Left = BE.Top = Formula.GetValue("_x0003Left");
-            BE.Right = Width - Formula.GetValue("_x0003Right");
-            BE.Bottom = this.Height - Formula.GetValue("_x0003Bottom");
+            BE.Left = BE.Top = Formula.E("_x0003Left");
+            BE.Right = Width - Formula.E("_x0003Right");
+            BE.Bottom = this.Height - Formula.E("_x0003Bottom");
 
             // Create the NativeControl
             GVC nativeControl = GVC.CreateNativeControl(Shape.BindingElement, "CommandView_1");

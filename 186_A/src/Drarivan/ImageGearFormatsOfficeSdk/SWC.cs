@@ -19,38 +19,38 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
         /// <summary>
         /// Both adjust values start at the same 11736 default.
         /// </summary>
-        protected override void SetDefinedFormulas()
+        protected override void U()
         {
-            Formula.SetFormula("adj1",
+            Formula.D("adj1",
                                "val 11736");
-            Formula.SetFormula("adj2",
+            Formula.D("adj2",
                                "val 11736");
         }
 
-        protected override System.Collections.Generic.ICollection<NopiPathItem> NativePathList(
+        protected override System.Collections.Generic.ICollection<NopiPathItem> T(
             System.Collections.Generic.ICollection<NopiElement> pathList)
         {
-            Formula.SetFormula("wd3",
+            Formula.D("wd3",
                                "*/ w 1 3");
-            Formula.SetFormula("wd2",
+            Formula.D("wd2",
                                "*/ h 1 3");
-            Formula.SetFormula("hd2",
+            Formula.D("hd2",
                                "*/ hd3 4 10");
-            Formula.SetFormula("hd3",
+            Formula.D("hd3",
                                "*/ hd2 7062 10000");
             // Example: with w 300, wd3 is 100 and the default adj2 gives 100*11736/45000, about
             // 26.1.
-            Formula.SetFormula("_x00032RightDec",
+            Formula.D("_x00032RightDec",
                                "*/ wd3 adj2 45000");
-            Formula.SetFormula("_x00031RightDec",
+            Formula.D("_x00031RightDec",
                                "*/ wd3 adj1 45000");
-            Formula.SetFormula("_x00031BottomDec",
+            Formula.D("_x00031BottomDec",
                                "_x00032 + _x00033");
-            Formula.SetFormula("_x00032BottomDec",
+            Formula.D("_x00032BottomDec",
                                "_x00031 + _x00033");
-            Formula.SetFormula("Left",
+            Formula.D("Left",
                                "(h - hd3)");
-            Formula.SetFormula("_x00033BottomDec",
+            Formula.D("_x00033BottomDec",
                                "_x0003Bottom + _x00031");
 
             double Left = GetX("l");
@@ -63,10 +63,10 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
             double _x00031Top = GetY("_x00031Top");
 
             // Used to scale the binding element
-            BE.Left = Formula.GetValue("l");
-            BE.Top = Formula.GetValue("_x00031BottomDec");
-            BE.Right = Width - Formula.GetValue("_x00033BottomDec");
-            BE.Bottom = this.Height - Formula.GetValue("_x00032BottomDec");
+            BE.Left = Formula.E("l");
+            BE.Top = Formula.E("_x00031BottomDec");
+            BE.Right = Width - Formula.E("_x00033BottomDec");
+            BE.Bottom = this.Height - Formula.E("_x00032BottomDec");
 
             // Create the NativeControl
             GVC nativeControl = GVC.CreateNativeControl(Shape.BindingElement, "WaveBanner");

@@ -55,7 +55,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
 
                         if (shapeGuide.Name != null && shapeGuide.Formula != null)
                         {
-                            Formula.SetFormula(shapeGuide.Name.Value, shapeGuide.Formula.Value);
+                            Formula.D(shapeGuide.Name.Value, shapeGuide.Formula.Value);
                         }
                     }
                 }
@@ -66,7 +66,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
 
         #region Protected Methods ..................................................................
 
-        protected override ICollection<NopiPathItem> NativePathList(ICollection<NopiElement> pathList)
+        protected override ICollection<NopiPathItem> T(ICollection<NopiElement> pathList)
         {
 
             if (shapePathList == null)
@@ -75,8 +75,8 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 return null;
             }
 
-            double W = Formula.GetValue("w");
-            double H = Formula.GetValue("h");
+            double W = Formula.E("w");
+            double H = Formula.E("h");
 
             if (textRectangle != null)
             {
@@ -85,22 +85,22 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 {
                     // The scale factors still hold the values of the previous call here, since
                     // they are set inside the path loop below; on the first call they are zero.
-                    BE.Left = signVariable1 * Formula.GetValue(textRectangle.Left.Value);
+                    BE.Left = signVariable1 * Formula.E(textRectangle.Left.Value);
                 }
 
                 if (textRectangle.Top != null)
                 {
-                    BE.Top = signVariable2 * Formula.GetValue(textRectangle.Top.Value);
+                    BE.Top = signVariable2 * Formula.E(textRectangle.Top.Value);
                 }
 
                 if (textRectangle.Right != null)
                 {
-                    BE.Right = signVariable1 * Formula.GetValue(textRectangle.Right.Value);
+                    BE.Right = signVariable1 * Formula.E(textRectangle.Right.Value);
                 }
 
                 if (textRectangle.Bottom != null)
                 {
-                    BE.Bottom = signVariable2 * Formula.GetValue(textRectangle.Bottom.Value);
+                    BE.Bottom = signVariable2 * Formula.E(textRectangle.Bottom.Value);
                 }
             }
 
@@ -156,12 +156,12 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
         /// </summary>
         private double NativeControlX(string val)
         {
-            return StartX + (signVariable1 * Formula.GetValue(val));
+            return StartX + (signVariable1 * Formula.E(val));
         }
 
         private double NativeControlY(string val)
         {
-            return StartY + (signVariable2 * Formula.GetValue(val));
+            return StartY + (signVariable2 * Formula.E(val));
         }
 
         private GVC CreateNativePath(DocumentFormat.OpenXml.Drawing.Path p)
@@ -248,10 +248,10 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                     DocumentFormat.OpenXml.Drawing.ArcTo arcTo
                                     = (DocumentFormat.OpenXml.Drawing.ArcTo)element;
                     // The radii are scaled like coordinates; the angles are not scaled.
-                    double Wr = signVariable1 * Formula.GetValue(arcTo.WidthRadius);
-                    double HRadius = signVariable2 * Formula.GetValue(arcTo.HeightRadius);
-                    double st_angle = Formula.GetValue(arcTo.StartAngle);
-                    double swAngle = Formula.GetValue(arcTo.SwingAngle);
+                    double Wr = signVariable1 * Formula.E(arcTo.WidthRadius);
+                    double HRadius = signVariable2 * Formula.E(arcTo.HeightRadius);
+                    double st_angle = Formula.E(arcTo.StartAngle);
+                    double swAngle = Formula.E(arcTo.SwingAngle);
                     double endX;
                     double endY;
 

@@ -2,7 +2,6 @@ using System.Windows.Media;
 
 using DocumentFormat.OpenXml.Vml;
 
-using Drarivan.ImageGearKnowledge;
 using Drarivan.PresentationKnowledge;
 
 namespace Drarivan.OfficeKnowledge

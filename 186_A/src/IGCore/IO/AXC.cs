@@ -2,7 +2,6 @@ using System;
 using System.Collections;
 using DocumentFormat.OpenXml;
 using System.Windows;
-using IGCore.Media;
 using DocumentFormat.OpenXml.Spreadsheet;
 using Brush = System.Windows.Media.Brush;
 using Color = DocumentFormat.OpenXml.Spreadsheet.Color;

@@ -3,7 +3,6 @@ using System.Linq;
 using System.Windows;
 using DocumentFormat.OpenXml.Presentation;
 using DocumentFormat.OpenXml.Packaging;
-using ImGearPresentation;
 using Core=ImageGear.Core;
 
 

@@ -2,7 +2,6 @@ using System.Windows;
 using DocumentFormat.OpenXml.Packaging;
 using DocumentFormat.OpenXml.Presentation;
 using System.IO.Packaging;
-using ImGearPresentation;
 using Core=ImageGear.Core;
 
 

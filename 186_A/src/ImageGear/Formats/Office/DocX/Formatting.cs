@@ -7,7 +7,6 @@ using System.Windows.Media;
 using System.Windows.Media.TextFormatting;
 using DocumentFormat.OpenXml.Wordprocessing;
 using ImageGear.Formats.Office.Wordprocessing;
-using ImageGear.Formats.Vector;
 using ParagraphBorders = DocumentFormat.OpenXml.Wordprocessing.ParagraphBorders;
 
 namespace ImageGear.Formats.Office.DocX

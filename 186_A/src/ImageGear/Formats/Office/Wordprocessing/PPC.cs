@@ -195,7 +195,7 @@ namespace ImageGear.Formats.Office.Wordprocessing
 
         #region Internal Methods
 
-        public void G(Double left, Double top, Double width, Double height, Double baseline, FlowDirection flowDirection, List<CXC.BXC> customTabStops, IList<TextSpan<TextRun>> runSpans, TextLine textLine, NNC paragraph, ONC context)
+        public void G(Double left, Double top, Double width, Double height, Double baseline, FlowDirection flowDirection, List<YNC.XNC> customTabStops, IList<TextSpan<TextRun>> runSpans, TextLine textLine, NNC paragraph, ONC context)
         {
             // Tab-aware inlines also need the line's tab stops, run spans and paragraph before
             // they are positioned.

@@ -1,0 +1,57 @@
+// Written from its callers (part 186): no file of the part holds this class. It is a worksheet cell in the
+// Excel build's element model (COC.Cells; JTC, a merged range, derives from it): made for a grid column of a
+// row on a page (NE, from the sheet's w:c or empty), holding its text paragraph (Content, an LTC) and its
+// cell reference (Reference); the cell's borders, fill and other look are kept in its style under FB, IB, JB
+// and KB. Those are registered under names from the part's hidden string table, which stays unread, and how
+// a cell is read and drawn is in no file, so those members stop with an error naming what is missing.
+namespace A
+{
+    using System.Windows;
+    using DocumentFormat.OpenXml.Spreadsheet;
+    using ImageGear.Core;
+
+    internal class ITC : LMC
+    {
+        private const string NoRules = "The worksheet cell (ITC) is not in the files: how a cell is read and drawn is missing.";
+
+        public static readonly DependencyProperty FB = Unregistered();
+
+        public static readonly DependencyProperty IB = Unregistered();
+
+        public static readonly DependencyProperty JB = Unregistered();
+
+        public static readonly DependencyProperty KB = Unregistered();
+
+        public ITC(VCD element) : base(element)
+        {
+        }
+
+        public LTC Content { get; set; }
+
+        public WOC Reference { get; set; }
+
+        private static DependencyProperty Unregistered()
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The worksheet cell's style properties (ITC.FB, IB, JB, KB) are registered under names from the hidden string table, which is not decoded.");
+            return null;
+        }
+
+        public static ITC NE(uint column, COC row, XVC sheet, ZWC workbook, VCD parent)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+            return null;
+        }
+
+        public static ITC NE(Cell cell, COC row, WVC page, XVC sheet, ZWC workbook, VCD parent)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+            return null;
+        }
+
+        public override LMC WC(JWD document)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+            return null;
+        }
+    }
+}
