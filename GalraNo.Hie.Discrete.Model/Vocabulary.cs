@@ -75,9 +75,6 @@ namespace GalraNo.Hie.Discrete.Model
 
         [Display(Name = "Medication", Order = 0)]
         public string Description { get; set; }
-
-        [Display(Name = "Start Date", Order = 1)]
-        public string StartDate { get; set; }
     }
 
     /// <summary>One of the patient's procedures as the current-items dialog lists it.</summary>

@@ -131,6 +131,8 @@ CREATE TABLE IF NOT EXISTS nx_template_set (
     row_id          varchar(36) NOT NULL PRIMARY KEY,
     prepopulate_ind char(1) DEFAULT 'N'
 );
+-- db/260 makes the table first, without the column.
+ALTER TABLE nx_template_set ADD COLUMN IF NOT EXISTS prepopulate_ind char(1) DEFAULT 'N';
 
 CREATE TABLE IF NOT EXISTS nx_template_set_member (
     row_id          varchar(36) NOT NULL PRIMARY KEY,

@@ -539,13 +539,6 @@ Friend Enum MITAREXFileMaintRptsTypes As Short
     iDateTypeFilter = ReportFilterType.mmReportDateType
 End Enum
 
-Friend NotInheritable Class MITAREXConstants
-    Public Const NGTEMPTBLLOC As Byte = ReportTempTbls.mmCustomTempTbl   ' modSIMRVUUpd's "FC" table
-    Public Const NGFILTERWHERE As Byte = 1
-    Private Sub New()
-    End Sub
-End Class
-
 Friend NotInheritable Class NGEComboFilterFields
     Public Enum enumNGEFilterTypes As Byte
         enumNGEDetailDueFilter = ReportFilterType.mmReportCharType     ' set-up loop default

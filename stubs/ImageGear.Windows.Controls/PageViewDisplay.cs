@@ -10,20 +10,6 @@ namespace ImageGear.Windows.Controls
 {
     public class PageViewDisplay : ImGearPageDisplay
     {
-        public PageViewDisplay()
-        {
-        }
-
-        public PageViewDisplay(ImGearPage page)
-            : base(page)
-        {
-        }
-
-        public PageViewDisplay(ImGearPage page, ImGearAnnotationPage artPage)
-            : base(page, artPage)
-        {
-        }
-
         /// <summary>
         /// The ID of the topmost mark of the display's ART page at a point of the view, or -1 where there is none.
         /// </summary>

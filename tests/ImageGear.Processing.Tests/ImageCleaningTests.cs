@@ -35,7 +35,8 @@ namespace ImageGear.Processing.Tests
 
             Assert.Equal(ImGearErrorCodes.IP_FUNCTION_NOT_APPLICABLE_TO_DIB, refused.ErrorCode);
         }
-            // A bilevel page whose inked share is above the threshold is inverted through its
+
+        // A bilevel page whose inked share is above the threshold is inverted through its
         // palette; one below it is left as it is.
         [Fact]
         public void InvertBlackImageInvertsOnlyPagesDarkerThanTheThreshold()

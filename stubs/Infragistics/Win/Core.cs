@@ -21,7 +21,6 @@ namespace Infragistics.Win
     public enum EmbeddableElementDisplayStyle { Default, Standard, Office2007, VisualStudio2005, WindowsVista, System }
     public enum UIElementButtonStyle { Default, Button, Flat, Borderless, Office2003BorderlessButton, Office2007RibbonButton, VisualStudio, VisualStudio2005Button, WindowsVista, WindowsVistaButton, WindowsXPCommandButton, WindowsXPButton, ButtonSoft, FlatBorderless, Office2010Button }
     public enum UIElementBorderStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised, InsetSoft, RaisedSoft, Etched }
-    public enum ButtonDisplayStyle { Always }
 
     /// <summary>
     /// The steps of drawing one element, each offered to the draw filter (a filter that returns True

@@ -82,17 +82,10 @@ namespace Infragistics.Win.UltraWinGrid
     {
         /// <summary>Raised before the active cell is left (Cancel keeps it).</summary>
         public event CancelEventHandler BeforeCellDeactivate;
-        /// <summary>Raised before a column's filter changes; the stand-in raises it from RaiseBeforeRowFilterChanged.</summary>
+        /// <summary>Raised before a column's filter changes.</summary>
         public event BeforeRowFilterChangedEventHandler BeforeRowFilterChanged;
         /// <summary>Raised before a column's filter list drops down.</summary>
         public event BeforeRowFilterDropDownEventHandler BeforeRowFilterDropDown;
-
-        /// <summary>Raises BeforeCellDeactivate; true when a handler cancelled.</summary>
-        public bool RaiseBeforeCellDeactivate() { var e = new CancelEventArgs(); BeforeCellDeactivate?.Invoke(this, e); return e.Cancel; }
-        /// <summary>Raises BeforeRowFilterChanged with that new filter; true when a handler cancelled.</summary>
-        public bool RaiseBeforeRowFilterChanged(ColumnFilter newColumnFilter) { var e = new BeforeRowFilterChangedEventArgs(newColumnFilter); BeforeRowFilterChanged?.Invoke(this, e); return e.Cancel; }
-        /// <summary>Raises BeforeRowFilterDropDown with that list; true when a handler cancelled.</summary>
-        public bool RaiseBeforeRowFilterDropDown(ValueList valueList) { var e = new BeforeRowFilterDropDownEventArgs(valueList); BeforeRowFilterDropDown?.Invoke(this, e); return e.Cancel; }
     }
 
     /// <summary>Check boxes in a combo's list: CheckStateMember names the column holding each row's check.</summary>

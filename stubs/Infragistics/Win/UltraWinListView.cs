@@ -235,9 +235,6 @@ namespace Infragistics.Win.UltraWinListView
         public event ItemActivatedEventHandler ItemActivated;
         public event ItemDoubleClickEventHandler ItemDoubleClick;
 
-        /// <summary>Raises ItemDoubleClick for item, as a double click on its row does.</summary>
-        public void PerformItemDoubleClick(UltraListViewItem item) => ItemDoubleClick?.Invoke(this, new ItemDoubleClickEventArgs(item));
-
         private int RowHeight => Font.Height + 4;
 
         protected override void CreateChildElements(UIElement parent)

@@ -114,7 +114,6 @@ namespace Infragistics.Win.UltraWinToolbars
     public class ApplicationMenu
     {
         public ApplicationMenuArea ToolAreaLeft { get; } = new ApplicationMenuArea();
-        public ApplicationMenuArea ToolAreaRight { get; } = new ApplicationMenuArea();
     }
 
     public class QuickAccessToolbar
@@ -153,20 +152,6 @@ namespace Infragistics.Win.UltraWinToolbars
         public void SetContextMenuUltra(Control control, string popupMenuKey)
         {
             m_contextMenus[control] = popupMenuKey;
-        }
-
-        /// <summary>The key of the pop-up menu tool that is the control's context menu (null for none).</summary>
-        public string GetContextMenuUltra(Control control)
-        {
-            string key;
-            return m_contextMenus.TryGetValue(control, out key) ? key : null;
-        }
-
-        /// <summary>Selects the ribbon tab and raises AfterRibbonTabSelected, as a click on the tab does.</summary>
-        public void SelectRibbonTab(RibbonTab tab)
-        {
-            Ribbon.SelectedTab = tab;
-            AfterRibbonTabSelected?.Invoke(this, new RibbonTabEventArgs(tab));
         }
     }
 }

@@ -7,7 +7,6 @@ namespace GalraNo.EMR.Dialogs
     using GalraNo.Data;
     using GalraNo.EMR.Data;
     using GalraNo.EMR.Dialogs.Documents;
-using NGDB = GalraNo.Data.NGDB;
 
     internal class SecurityDatabaseHelper
     {

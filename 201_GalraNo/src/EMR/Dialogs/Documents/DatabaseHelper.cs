@@ -9,7 +9,6 @@ using GalraNo.Util;
 using GalraNo.EMR.Data;
 using GalraNo.Engine.EHR.Email;
 using GalraNo.EMR.Cache;
-using NGDB = GalraNo.Data.NGDB;
 
 namespace GalraNo.EMR.Dialogs.Documents
 {
