@@ -16,6 +16,9 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string User = "testuser";
         private const string Password = "<password>";
         private const string HandlerDll = "GalraNo.GaldaRel.MessageHandlers.dll";
+        // The system heartbeat's handler (type GUID and id of SystemLevelPingMessage): its tests send heartbeats,
+        // one for each portal system the database holds.
+        private const string PingSystemHandler = "A008110D5C454753A2860C88DAD7526APING_SYS";
 
         [Theory]
         [InlineData(typeof(GalraNo.GaldaRel.MessageHandlers.AccountSettingsMessageHandlerUnitTest1))]
@@ -77,16 +80,16 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         [InlineData(typeof(GalraNo.NextMD.MessageHandlers.PatientPreferredPharmacyUnitTest1))]
         [InlineData(typeof(GalraNo.NextMD.MessageHandlers.SSOPracticesUploadTestUnitTest))]
         [InlineData(typeof(GalraNo.NextMD.MessageHandlers.SingleSignOnEnrollmentUnitTest))]
-        [InlineData(typeof(GalraNo.NextMD.MessageHandlers.SystemLevelPingMessageUnitTest))]
-        [InlineData(typeof(GalraNo.NextMD.MessageHandlers.SystemLevelPingMessageUnitTest2))]
+        [InlineData(typeof(GalraNo.NextMD.MessageHandlers.SystemLevelPingMessageUnitTest), PingSystemHandler)]
+        [InlineData(typeof(GalraNo.NextMD.MessageHandlers.SystemLevelPingMessageUnitTest2), PingSystemHandler)]
         [InlineData(typeof(GalraNo.NextMD.MessageHandlers.UpdateDocumentReadStatus))]
-        public void RoundTripTestRunsToItsEnd(Type roundTripTest)
+        public void RoundTripTestRunsToItsEnd(Type roundTripTest, string handlerKey = null)
         {
             OdbcDataSource dsn = new OdbcDataSource(Dsn, User, Password);
             TestConfig config = new TestConfig(dsn);
             MessageHandlerDictionary handlers = new MessageHandlerDictionary();
             Assert.True(handlers.LoadFromAssembly(HandlerDll));
-            AutomatedTestBase test = (AutomatedTestBase)Activator.CreateInstance(roundTripTest, dsn, dsn, new MessageHandler(handlers), config, config);
+            AutomatedTestBase test = (AutomatedTestBase)Activator.CreateInstance(roundTripTest, dsn, dsn, handlerKey == null ? new MessageHandler(handlers) : handlers[handlerKey], config, config);
             List<string> log = new List<string>();
             test.OnEvent += log.Add;
 
