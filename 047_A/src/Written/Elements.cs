@@ -31,6 +31,12 @@ namespace A
 
         public event IVD D;
 
+        /// <summary>
+        /// The object that the element stands for in the Office add-on's layout model (186: its element
+        /// classes link themselves here when they are made, and find one another from the nodes).
+        /// </summary>
+        public object CQ { get; set; }
+
         protected VCD(string prefix, string localName, string namespaceURI, JWD document)
             : base(prefix, localName, namespaceURI, document)
         {
@@ -149,12 +155,25 @@ namespace A
         }
     }
 
-    /// <summary>A window that shows an SVG document (the image element opens a child window for a linked SVG).</summary>
+    /// <summary>
+    /// A window that shows an SVG document (the image element opens a child window for a linked SVG). The
+    /// Office add-on (186) lays its pages out in it: N is the layout position where the next block goes, O
+    /// the area inside the page margins (F, G: its left and top; H, I: its width and height), K and L the
+    /// window's height and width (186 reads K as the page's bottom limit and hands L on as the page width).
+    /// </summary>
     internal interface WID
     {
         WID V(long width, long height);
 
         JWD J { get; set; }
+
+        ZID N { get; }
+
+        NND O { get; }
+
+        double K { get; }
+
+        double L { get; }
     }
 
     /// <summary>An SVG document: the window it belongs to, its namespaces and its loading from a stream.</summary>
@@ -172,6 +191,15 @@ namespace A
         {
             get { return this.window; }
         }
+
+        /// <summary>The document's root element, under which 186 lays out a page's blocks.</summary>
+        public XmlElement AO
+        {
+            get { return this.DocumentElement; }
+        }
+
+        /// <summary>Set on every page 186 makes when it is made (a page is not the last until told so).</summary>
+        public bool IsNotLastPage { get; set; }
 
         /// <summary>The namespace manager that the elements' XPath look-ups use.</summary>
         public XmlNamespaceManager XR

@@ -47,7 +47,7 @@ namespace A
     internal class LSD : TQD
     {
         private static readonly Regex NumberPattern = new Regex(@"^\s*[-+]?(\d+\.?\d*|\.\d+)([eE][-+]?\d+)?");
-        private readonly double value;
+        private double value;
 
         public LSD(string text)
         {
@@ -55,9 +55,11 @@ namespace A
             this.value = match.Success ? EOD.H(match.Value) : 0.0;
         }
 
+        /// <summary>The value in user units; 186 sets it before it writes the length out (K).</summary>
         public double I
         {
             get { return this.value; }
+            set { this.value = value; }
         }
     }
 
@@ -74,6 +76,18 @@ namespace A
             this.owner = owner;
             this.propertyName = propertyName;
             this.direction = direction;
+        }
+
+        /// <summary>The name of the attribute the length is the value of.</summary>
+        public string N
+        {
+            get { return this.propertyName; }
+        }
+
+        /// <summary>The length as attribute text: its value in user units, in the invariant culture.</summary>
+        public string K
+        {
+            get { return this.I.ToString(CultureInfo.InvariantCulture); }
         }
     }
 
@@ -556,9 +570,31 @@ namespace A
     /// <summary>A point of a text's glyph.</summary>
     internal interface SHD { }
 
-    /// <summary>The extent of a text's glyph.</summary>
+    /// <summary>
+    /// A rectangle: the extent of a text's glyph, or a window's area inside the page margins (WID.O). F and
+    /// G are its left and top, H and I its width and height.
+    /// </summary>
     internal sealed class NND
     {
+        public NND()
+        {
+        }
+
+        public NND(double left, double top, double width, double height)
+        {
+            this.F = left;
+            this.G = top;
+            this.H = width;
+            this.I = height;
+        }
+
+        public double F { get; private set; }
+
+        public double G { get; private set; }
+
+        public double H { get; private set; }
+
+        public double I { get; private set; }
     }
 
     /// <summary>

@@ -546,11 +546,11 @@ namespace A
         {
             // The parent group transforms are appended after the shape's own ones, so they apply
             // last and move the shape into the group's coordinate space.
-            TransformGroup currTransforms = ShapeTransform.J();
+            System.Windows.Media.TransformGroup currTransforms = ShapeTransform.J();
 
             if (parentGroup != null)
             {
-                TransformGroup transforms = parentGroup.J();
+                System.Windows.Media.TransformGroup transforms = parentGroup.J();
                 foreach (System.Windows.Media.Transform transform in transforms.Children)
                 {
                     currTransforms.Children.Add(transform);
@@ -652,7 +652,7 @@ namespace A
                     // drawn for them.
                     if (c.Stroke)
                     {
-                        element.BD = strokeWidth;
+                        element.StrokeWidth = strokeWidth;
                         element.StrokeColor = strokeColor;
                         element.StrokeDashArray = strokeDashes;
                     }
@@ -663,7 +663,7 @@ namespace A
 
             foreach (NopiElement child in childs)
             {
-                child.BD = strokeWidth;
+                child.StrokeWidth = strokeWidth;
                 child.StrokeColor = strokeColor;
                 // Child elements are filled with the stroke colour, for example arrowheads. An
                 // open GVC path is left unfilled so it is not closed into a solid shape.

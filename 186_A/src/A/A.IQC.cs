@@ -47,7 +47,7 @@ namespace A
                     string name = picture.NonVisualPictureProperties.NonVisualDrawingProperties.Name;
                     if (!String.IsNullOrEmpty(name))
                     {
-                        Y.AD = name;
+                        Y.Id = name;
                     }
                 }
             }

@@ -73,7 +73,7 @@ namespace A
                     // An absent or empty name keeps whatever name the base already holds.
                     if (!String.IsNullOrEmpty(name))
                     {
-                        Y.AD = name;
+                        Y.Id = name;
                     }
                 }
 

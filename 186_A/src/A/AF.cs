@@ -86,7 +86,7 @@ namespace A
 			int position = 0;
 			TextLineBreak lineBreak = null;
 			this.runSource.C = run;
-			STC paragraphProperties = new STC(flowDirection, justification, false, false, new BSC(null, this.context), System.Windows.TextWrapping.NoWrap, lineSpacing, 0.0, 0.0);
+			JOC paragraphProperties = new JOC(flowDirection, justification, false, false, new BSC(null, this.context), System.Windows.TextWrapping.NoWrap, lineSpacing, 0.0, 0.0);
 			while (position < run.Text.Length)
 			{
 				// Zero means no spacing rule was set, so the formatter's natural line height is
@@ -223,7 +223,7 @@ namespace A
 				int position = 0;
 				TextLineBreak lineBreak = null;
 				this.paragraphSource.C = paragraph;
-				STC paragraphProperties = new STC(flowDirection, justification, isFirstLine, false, new BSC(null, this.context), System.Windows.TextWrapping.Wrap, lineSpacing, 0.0, 0.0);
+				JOC paragraphProperties = new JOC(flowDirection, justification, isFirstLine, false, new BSC(null, this.context), System.Windows.TextWrapping.Wrap, lineSpacing, 0.0, 0.0);
 				while (position < length)
 				{
 					if (lineSpacing != 0.0)
@@ -547,7 +547,7 @@ namespace A
 					minimumWidth = this.H(null, JZC.B(20721), style).Width;
 				}
 				this.paragraphSource.C = paragraph;
-				STC paragraphProperties = new STC(flowDirection, justification, isFirstLine, false, new BSC(null, this.context), System.Windows.TextWrapping.Wrap, lineSpacing, firstLineIndent, 0.0);
+				JOC paragraphProperties = new JOC(flowDirection, justification, isFirstLine, false, new BSC(null, this.context), System.Windows.TextWrapping.Wrap, lineSpacing, firstLineIndent, 0.0);
 				while (position < length)
 				{
 					if (lineSpacing != 0.0)
@@ -870,7 +870,7 @@ namespace A
 		: base (owner, container)
 		{
 			this.background = background;
-			Y.AD = JZC.B(273);
+			Y.Id = JZC.B(273);
 		}
 
 		internal static GXC JB(DocumentFormat.OpenXml.Presentation.Background background, JYC owner, IYC partSource, DTC container)

@@ -146,7 +146,7 @@ namespace A {
 			line = GVC.HE(run.BindingElement, null, false);
 			// Non-solid brushes fall back to black since only a single color can be set on the
 			// line.
-			line.CD = (solidColorBrush?.Color ?? global::System.Windows.Media.Color.FromRgb(0, 0, 0));
+			line.StrokeColor = (solidColorBrush?.Color ?? global::System.Windows.Media.Color.FromRgb(0, 0, 0));
 			if (decoration.Pen.DashStyle != null)
 				{
 					DoubleCollection dashes;
@@ -158,7 +158,7 @@ namespace A {
 									double[] array;
 									array = new double[dashes.Count];
 									dashes.CopyTo(array, 0);
-									line.DD = array;
+									line.StrokeDashArray = array;
 								}
 						}
 				}
@@ -190,7 +190,7 @@ namespace A {
 			line.HF(run.BoundingBox.F + run.BoundingBox.H, offset, true);
 			line.FF();
 			line.QC();
-			run.LD(line);
+			run.AddDecoration(line);
 		}
 
 		/// <summary>
@@ -199,7 +199,7 @@ namespace A {
 		public static void C(NopiRunElement run) {
 			GVC line;
 			line = GVC.HE(run.BindingElement, null, false);
-			line.CD = global::System.Windows.Media.Color.FromRgb(0, 0, 0);
+			line.StrokeColor = global::System.Windows.Media.Color.FromRgb(0, 0, 0);
 			line.BD = run.Metrics.Properties.Typeface.StrikethroughThickness * run.Metrics.Properties.FontRenderingEmSize;
 			double offset;
 			offset = run.BoundingBox.G - run.Metrics.ActualBaseline;
@@ -213,7 +213,7 @@ namespace A {
 			line.HF(run.BoundingBox.F + run.BoundingBox.H, offset, true);
 			line.FF();
 			line.QC();
-			run.LD(line);
+			run.AddDecoration(line);
 		}
 
 		private static TextDecoration FindDecoration(NopiRunElement run, TextDecorationLocation location) {
@@ -494,8 +494,8 @@ namespace A {
 							IsLayoutLoading = true;
 							IsMasterLayoutLoading = true;
 							YUC group;
-							group = QWC.JB(shapeTree, this, null);
-								group.AD = JZC.B(20880);
+							group = QWC.NativeGroupFrame(shapeTree, this, null);
+								group.Id = JZC.B(20880);
 								O.AppendChild(group.BindingElement);
 						}
 				}
@@ -506,8 +506,8 @@ namespace A {
 						IsLayoutLoading = true;
 						IsMasterLayoutLoading = false;
 						YUC group;
-						group = QWC.JB(shapeTree, this, null);
-							group.AD = JZC.B(20903);
+						group = QWC.NativeGroupFrame(shapeTree, this, null);
+							group.Id = JZC.B(20903);
 							O.AppendChild(group.BindingElement);
 					}
 			}
@@ -517,8 +517,8 @@ namespace A {
 			shapeTree = slideData.ShapeTree;
 			if (shapeTree != null) {
 				YUC group;
-				group = QWC.JB(shapeTree, this, null);
-				group.AD = JZC.B(20926);
+				group = QWC.NativeGroupFrame(shapeTree, this, null);
+				group.Id = JZC.B(20926);
 				O.AppendChild(group.BindingElement);
 			}
 		}

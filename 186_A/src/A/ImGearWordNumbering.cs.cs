@@ -186,20 +186,20 @@ namespace A {
 
             if (text == null) {
                 // Remove the text/image fill from the character properties, since now we are setting the foreground
-                styleProperties.V(styleProperties.X(TMC.TextFill), false);
+                styleProperties.V(styleProperties.X(TMC.H), false);
             }
 
-            if (styleProperties.X(TMC.CharFontBold) == null) {
-                styleProperties.W<TMC>(element, TMC.CharFontBold, false);
+            if (styleProperties.X(TMC.M) == null) {
+                styleProperties.W<TMC>(element, TMC.M, false);
             }
-            if (styleProperties.X(TMC.CharFontItalic) == null) {
-                styleProperties.W<TMC>(element, TMC.CharFontItalic, false);
+            if (styleProperties.X(TMC.L) == null) {
+                styleProperties.W<TMC>(element, TMC.L, false);
             }
-            if (styleProperties.X(TMC.Strikethrough) == null) {
-                bool defaultStrikethrough = styleProperties.W<TMC>(element, TMC.Strikethrough, false);
+            if (styleProperties.X(XMC.EB) == null) {
+                bool defaultStrikethrough = styleProperties.W<TMC>(element, XMC.EB, false);
             }
-            if (styleProperties.X(TMC.TextColor) == null) {
-                styleProperties.W<TMC>(element, TMC.TextColor, true);
+            if (styleProperties.X(TMC.N) == null) {
+                styleProperties.W<TMC>(element, TMC.N, true);
             }
             // The flow direction decides which side of the text the marker goes on and which way
             // the alignment shifts below move it.
@@ -280,7 +280,7 @@ namespace A {
                     if (text == null) {
                         // When the number is generated from the level text, the inherited text
                         // colour is removed as well as the fill.
-                        styleProperties.V(styleProperties.X(TMC.TextColor), false);
+                        styleProperties.V(styleProperties.X(TMC.N), false);
                     }
                     // If text is null, the marker text is built from the level text, which
                     // requires OwnerItem to be set.

@@ -27,7 +27,7 @@ namespace A
 
         /// <summary>
         /// Attributes must be parsed first, since everything after depends on them. When the "to"
-        /// key is present, M and N give the position instead of K and L.
+        /// key is present, MarginLeft and MarginTop give the position instead of Left and Top.
         /// </summary>
         public virtual void Y()
         {
@@ -35,20 +35,20 @@ namespace A
 
             double x, y;
 
-            if (Attributes.C.ContainsKey("to") == true)
+            if (Attributes.Properties.ContainsKey("to") == true)
             {
-                x = Attributes.M;
-                y = Attributes.N;
+                x = Attributes.MarginLeft;
+                y = Attributes.MarginTop;
             }
             else
             {
-                x = Attributes.K;
-                y = Attributes.L;
+                x = Attributes.Left;
+                y = Attributes.Top;
             }
 
-            Size = new Size(Attributes.D, Attributes.E);
+            Size = new Size(Attributes.Width, Attributes.Height);
             Pos = new Point(x, y);
-            if (Attributes.F == false)
+            if (Attributes.HasWidthUnit == false)
             {
                 // A Shape's transform is read from its parent, other elements from themselves.
                 DocumentFormat.OpenXml.OpenXmlElement sourceElement = element is DocumentFormat.OpenXml.Vml.Shape ? element.Parent : element;
@@ -65,7 +65,7 @@ namespace A
             }
             // For a top-level shape in this mode the position moves into the shape's margins and
             // Pos is reset to the origin. Later drawing then works in shape-local coordinates.
-            if (Attributes.J == NQC.MQC.C)
+            if (Attributes.Position == NQC.PositionMode.Absolute)
             {
                 if (BaseElement == null)
                 {
@@ -184,11 +184,11 @@ namespace A
                 }
                 else if (child is ImageData imageData)
                 {
-                    // Only an ImagePart relationship produces an image, sized from attributes D
-                    // and E truncated to int.
+                    // Only an ImagePart relationship produces an image, sized from attributes Width
+                    // and Height truncated to int.
                     if (Document.WordDocument.MainDocumentPart.GetPartById((string)imageData.RelationshipId) is DocumentFormat.OpenXml.Packaging.ImagePart imagePart)
                     {
-                        Image = SOC.NF(ParentParagraph.BindingElement, imagePart.GetStream(), (int)Attributes.D, (int)Attributes.E, 0, 0, Document);
+                        Image = SOC.NF(ParentParagraph.BindingElement, imagePart.GetStream(), (int)Attributes.Width, (int)Attributes.Height, 0, 0, Document);
                         if (Image != null)
                         {
                             Image.Style = Style;
@@ -211,10 +211,10 @@ namespace A
                                 case DocumentFormat.OpenXml.Vml.Wordprocessing.WrapValues.Square:
                                 case DocumentFormat.OpenXml.Vml.Wordprocessing.WrapValues.Tight:
                                     Shape.Wrapping.Style = EQC.B;
-                                    Shape.Wrapping.Margin.Left = Attributes.O;
-                                    Shape.Wrapping.Margin.Top = Attributes.P;
-                                    Shape.Wrapping.Margin.Right = Attributes.Q;
-                                    Shape.Wrapping.Margin.Bottom = Attributes.R;
+                                    Shape.Wrapping.Margin.Left = Attributes.WrapDistanceLeft;
+                                    Shape.Wrapping.Margin.Top = Attributes.WrapDistanceTop;
+                                    Shape.Wrapping.Margin.Right = Attributes.WrapDistanceRight;
+                                    Shape.Wrapping.Margin.Bottom = Attributes.WrapDistanceBottom;
                                     break;
                             }
                         }

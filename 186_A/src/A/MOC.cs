@@ -35,9 +35,9 @@ namespace A
         {
             base.Y();
 
-            W.Color fillColor = Attributes.T != null ? Attributes.T.Value : W.Colors.White;
-            W.Color strokeColor = Attributes.U != null ? Attributes.U.Value : W.Colors.Black;
-            double strokeWeight = Attributes.V;
+            W.Color fillColor = Attributes.FillColor != null ? Attributes.FillColor.Value : W.Colors.White;
+            W.Color strokeColor = Attributes.StrokeColor != null ? Attributes.StrokeColor.Value : W.Colors.Black;
+            double strokeWeight = Attributes.StrokeWeight;
 
             // A stroked outline (stroked unset counts as true) is never thinner than 1.
             if (roundRectangle.Stroked == null || roundRectangle.Stroked.Value)
@@ -54,7 +54,7 @@ namespace A
             double top = Pos.Y;
             double right = left + Size.Width;
             double bottom = top + Size.Height;
-            double radius = Math.Min(Size.Width, Size.Height) * Attributes.Y;
+            double radius = Math.Min(Size.Width, Size.Height) * Attributes.Duration;
             PUC path = PUC.NF(Shape.BindingElement, "polyline");
 
             path.BoundingBox.F = left;
@@ -95,7 +95,7 @@ namespace A
 
             // Set after AB, because AB reads the stroke and fills StrokeDashArray.
             path.GE = FRC.E(StrokeDashArray, strokeWeight);
-            if (Attributes.J == NQC.MQC.C)
+            if (Attributes.Position == NQC.PositionMode.Absolute)
             {
                 if (BaseElement == null || BaseElement.Shape.HasFixedPosition)
                 {
@@ -107,11 +107,11 @@ namespace A
         protected override NQC Z()
         {
             NQC attributes = new NQC(roundRectangle.Style);
-            attributes.C.Add("coordsize", roundRectangle.CoordinateSize);
-            attributes.C.Add("fillcolor", roundRectangle.FillColor);
-            attributes.C.Add("strokecolor", roundRectangle.StrokeColor);
-            attributes.C.Add("strokeweight", roundRectangle.StrokeWeight);
-            attributes.C.Add("arcsize", roundRectangle.ArcSize);
+            attributes.Properties.Add("coordsize", roundRectangle.CoordinateSize);
+            attributes.Properties.Add("fillcolor", roundRectangle.FillColor);
+            attributes.Properties.Add("strokecolor", roundRectangle.StrokeColor);
+            attributes.Properties.Add("strokeweight", roundRectangle.StrokeWeight);
+            attributes.Properties.Add("arcsize", roundRectangle.ArcSize);
 
             AddCoordinateAttributes(attributes);
 
@@ -125,8 +125,8 @@ namespace A
         {
             if (roundRectangle.CoordinateSize != null)
             {
-                attributes.C.Add("coordsize", roundRectangle.CoordinateSize);
-                attributes.C.Add("coordorigin", "1791 1");
+                attributes.Properties.Add("coordsize", roundRectangle.CoordinateSize);
+                attributes.Properties.Add("coordorigin", "1791 1");
             }
         }
     }

@@ -189,7 +189,7 @@ namespace A
     {
       // The background is read from the fill attribute of the page root's first child. White is
       // used when there is no such rectangle or the attribute is empty.
-      VCD rectangle = page.PageRoot.FirstChild as VCD;
+      VCD rectangle = page.AO.FirstChild as VCD;
       if (rectangle == null)
         return new SolidColorBrush(Color.FromRgb(255, 255, 255));
 
@@ -368,7 +368,7 @@ namespace A
       FlowDirection direction = Defaults.FlowDirection;
       if (paragraphStyle != null)
       {
-        paragraphStyle.TryGetValue<FlowDirection>(NNC.FlowDirectionKey, ref direction);
+        paragraphStyle.TryGetValue<FlowDirection>(NNC.XB, ref direction);
       }
       return direction;
     }
@@ -393,7 +393,7 @@ namespace A
             Wordprocessing.ParagraphPropertiesDefault paraDefault = docDefaults.ParagraphPropertiesDefault;
             if (paraDefault != null && paraDefault.ParagraphPropertiesBaseStyle != null)
             {
-              NNC.ms_defaultParagraphStyle = NNC.ReadStyle(paraDefault.ParagraphPropertiesBaseStyle, this);
+              NNC.TF = NNC.WE(paraDefault.ParagraphPropertiesBaseStyle, this);
             }
             Wordprocessing.RunPropertiesDefault runDefault = docDefaults.RunPropertiesDefault;
             if (runDefault != null && runDefault.RunPropertiesBaseStyle != null)
@@ -413,10 +413,10 @@ namespace A
                 switch (openxmlstyle.Type.Value)
                 {
                   case Wordprocessing.StyleValues.Table:
-                    UMC.ms_defaultStyleId = openxmlstyle.StyleId.Value;
+                    UMC.NE = openxmlstyle.StyleId.Value;
                     break;
                   case Wordprocessing.StyleValues.Paragraph:
-                    NNC.ms_defaultStyleId = openxmlstyle.StyleId.Value;
+                    NNC.NE = openxmlstyle.StyleId.Value;
                     break;
                   case Wordprocessing.StyleValues.Numbering:
                     EYC.ms_defaultStyleId = openxmlstyle.StyleId.Value;
@@ -432,7 +432,7 @@ namespace A
               NVC style = null;
               if (openxmlstyle.StyleTableProperties != null)
               {
-                style = UMC.ReadProperties(openxmlstyle.StyleTableProperties, this);
+                style = UMC.WE(openxmlstyle.StyleTableProperties, this);
               }
               if (openxmlstyle.TableStyleConditionalFormattingTableRowProperties != null)
               {
@@ -444,7 +444,7 @@ namespace A
               }
               if (openxmlstyle.StyleParagraphProperties != null)
               {
-                style = NVC.MergeProperties(style, NNC.ReadStyle(openxmlstyle.StyleParagraphProperties, this), this);
+                style = NVC.MergeProperties(style, NNC.WE(openxmlstyle.StyleParagraphProperties, this), this);
               }
               if (openxmlstyle.StyleRunProperties != null)
               {
@@ -590,18 +590,18 @@ namespace A
         // The last page is fetched again for every body element, because dispatching a paragraph
         // or table can call AppendPage partway through.
         JWD page = m_pages[m_pages.Count - 1];
-        double pageWidth = page.SectionNode.ContentArea.Width;
+        double pageWidth = page.BO.O.H;
         Wordprocessing.Paragraph paragraph = element as Wordprocessing.Paragraph;
         if (paragraph != null)
         {
-          pageStyle = NNC.Dispatch(paragraph, pageStyle, page.PageRoot as VCD, pageWidth, null, this);
+          pageStyle = NNC.VE(paragraph, pageStyle, page.AO as VCD, pageWidth, null, this);
         }
         else
         {
           Wordprocessing.Table table = element as Wordprocessing.Table;
           if (table != null)
           {
-            UMC.Dispatch(table, pageStyle, pageWidth, page.PageRoot as VCD, null, this);
+            UMC.VE(table, pageStyle, pageWidth, page.AO as VCD, null, this);
             // After a table the carried paragraph style is dropped, so the next paragraph does not
             // continue from the one before the table.
             pageStyle = null;
@@ -713,13 +713,13 @@ namespace A
       XmlNode xmlDeclarationNode = newPage.AppendChild(newPage.CreateXmlDeclaration(JZC.B(3556), null, JZC.B(3563)));
       GWD sectionRoot = newPage.CreateElement(string.Empty, JZC.B(3570), JZC.B(1060)) as GWD;
 
-      FLD HorizontalResolution = new FLD(JZC.B(879), sectionRoot, CLD.LSFT_INT32, JZC.B(3577));
+      FLD HorizontalResolution = new FLD(sectionRoot, JZC.B(879), CLD.B, null, JZC.B(3577));
       HorizontalResolution.I = pageSize.Width;
       XmlAttribute sectionWidth = newPage.CreateAttribute(HorizontalResolution.N);
       sectionWidth.Value = HorizontalResolution.K;
       XmlAttribute xmlAttribute1 = sectionRoot.Attributes.Append(sectionWidth);
 
-      FLD VerticalResolution = new FLD(JZC.B(890), sectionRoot, CLD.INVALID, JZC.B(3577));
+      FLD VerticalResolution = new FLD(sectionRoot, JZC.B(890), CLD.A, null, JZC.B(3577));
       VerticalResolution.I = pageSize.Height;
       XmlAttribute sectionHeight = newPage.CreateAttribute(VerticalResolution.N);
       sectionHeight.Value = VerticalResolution.K;
@@ -794,16 +794,16 @@ namespace A
     private void InitGlobals()
     {
       ZRC.ResetDefaults();
-      NNC.ResetDefaults();
-      UMC.ResetDefaults();
+      NNC.TE();
+      UMC.TE();
       Numberer.ResetGlobals();
       ShapeTypeStorage.ResetGlobals();
     }
 
     private void ResetGlobals()
     {
-      NNC.ResetMultiPageParagraphSpacing(true);
-      UMC.ResetMultiPageParagraphSpacing();
+      NNC.UE(true);
+      UMC.UE();
 
       m_pages.Clear();
       Numberer.ClearLists(true);

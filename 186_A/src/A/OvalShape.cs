@@ -36,7 +36,7 @@ namespace A {
 			base.Y();
 
 			// A missing fill colour yields white and a missing stroke colour yields black.
-			Color? fillColor = Attributes.T.GetValueOrDefault(Colors.White);
+			Color? fillColor = Attributes.FillColor.GetValueOrDefault(Colors.White);
 
 			double radiusX = Size.Width / 2;
 			double radiusY = Size.Height / 2;
@@ -45,8 +45,8 @@ namespace A {
 				Pos.X + radiusX, Pos.Y + radiusY, radiusX, radiusY);
 			ellipse.HE = fillColor;
 
-			Color strokeColor = Attributes.U.GetValueOrDefault(Colors.Black);
-			double strokeWeight = Attributes.V;
+			Color strokeColor = Attributes.StrokeColor.GetValueOrDefault(Colors.Black);
+			double strokeWeight = Attributes.StrokeWeight;
 
 			// A stroked or unspecified oval gets a minimum weight of 1; only an explicitly
 			// unstroked oval keeps a weight below 1.
@@ -70,7 +70,7 @@ namespace A {
 
 			ellipse.GE = FRC.E(StrokeDashArray, strokeWeight);
 
-			if (Attributes.J == NQC.MQC.C) {
+			if (Attributes.Position == NQC.PositionMode.Absolute) {
 				if (BaseElement == null || BaseElement.Shape.HasFixedPosition) {
 					Shape.HasFixedPosition = true;
 				}
@@ -83,11 +83,11 @@ namespace A {
 		protected override NQC Z() {
 			NQC style = new NQC(oval.Style);
 
-			style.C.Add(JZC.B(4023), oval.CoordinateSize);
-			style.C.Add(JZC.B(4124), oval.CoordinateOrigin);
-			style.C.Add(JZC.B(4042), oval.FillColor);
-			style.C.Add(JZC.B(4061), oval.StrokeColor);
-			style.C.Add(JZC.B(4084), oval.StrokeWeight);
+			style.Properties.Add(JZC.B(4023), oval.CoordinateSize);
+			style.Properties.Add(JZC.B(4124), oval.CoordinateOrigin);
+			style.Properties.Add(JZC.B(4042), oval.FillColor);
+			style.Properties.Add(JZC.B(4061), oval.StrokeColor);
+			style.Properties.Add(JZC.B(4084), oval.StrokeWeight);
 
 			AddCoordinateDefaults(style);
 
@@ -100,17 +100,17 @@ namespace A {
 			// neither keeps none.
 			if (oval.CoordinateSize != null || oval.CoordinateOrigin != null) {
 				if (oval.CoordinateOrigin != null) {
-					style.C.Add(JZC.B(4124), oval.CoordinateOrigin);
+					style.Properties.Add(JZC.B(4124), oval.CoordinateOrigin);
 				}
 				else {
-					style.C.Add(JZC.B(4124), JZC.B(4147));
+					style.Properties.Add(JZC.B(4124), JZC.B(4147));
 				}
 
 				if (oval.CoordinateSize != null) {
-					style.C.Add(JZC.B(4023), oval.CoordinateSize);
+					style.Properties.Add(JZC.B(4023), oval.CoordinateSize);
 				}
 				else {
-					style.C.Add(JZC.B(4023), JZC.B(6567));
+					style.Properties.Add(JZC.B(4023), JZC.B(6567));
 				}
 			}
 		}

@@ -17,6 +17,30 @@ namespace A
 			private double control2Y;
 
 			/// <summary>
+			/// The curve's two command letters are entries of the part's hidden string table whose
+			/// offsets no file names (the quadratic curve reads its own with JZC.B); the table's loader
+			/// would set them. The table is not in the files, so the first curve made stops at JZC's
+			/// start, like every JZC.B look-up.
+			/// </summary>
+			private static readonly byte[] Table = JZC.A;
+
+			private static readonly string AbsoluteCommand = null;
+
+			private static readonly string RelativeCommand = null;
+
+			/// <summary>
+			/// The WPF segment built here is used only to measure bounds, as for the quadratic curve.
+			/// </summary>
+			public CubicCurveCommand(double startX, double startY, double control1X, double control1Y, double control2X, double control2Y, double endX, double endY, bool relative)
+				: base(relative ? RelativeCommand : AbsoluteCommand, startX, startY, endX, endY, new System.Windows.Media.BezierSegment(new Point(control1X, control1Y), new Point(control2X, control2Y), new Point(endX, endY), true))
+			{
+				this.control1X = control1X;
+				this.control1Y = control1Y;
+				this.control2X = control2X;
+				this.control2Y = control2Y;
+			}
+
+			/// <summary>
 			/// Output order is the first control, the second control, then the end, as cubic path
 			/// syntax expects.
 			/// </summary>

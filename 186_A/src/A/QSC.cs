@@ -50,11 +50,11 @@ namespace A
                 }
             }
             NQC shapeStyle = new NQC((string)styleValue);
-            Size size = new Size(shapeStyle.D, shapeStyle.E);
-            Point position = new Point(shapeStyle.K, shapeStyle.L);
-            // Only a shape whose style has F unset gets the parent transform applied. When F is
+            Size size = new Size(shapeStyle.Width, shapeStyle.Height);
+            Point position = new Point(shapeStyle.Left, shapeStyle.Top);
+            // Only a shape whose style has HasWidthUnit unset gets the parent transform applied. When HasWidthUnit is
             // set, the style values are used as they stand.
-            if (!shapeStyle.F && element.Parent != null)
+            if (!shapeStyle.HasWidthUnit && element.Parent != null)
             {
                 VmlCoordinateTransform parentTransform = new VmlCoordinateTransform(context.ShapeTypeStorage, element.Parent);
                 size = parentTransform.Transform(size);

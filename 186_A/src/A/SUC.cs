@@ -129,7 +129,7 @@ namespace A
 				{
 					string objectName = m_Frame.NonVisualGraphicFrameProperties.NonVisualDrawingProperties.Name;
 					if( !string.IsNullOrEmpty( objectName ) )
-						Y.AD = objectName;
+						Y.Id = objectName;
 				}
 			}
 

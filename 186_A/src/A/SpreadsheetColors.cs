@@ -127,9 +127,9 @@ namespace A {
 					// non-hex string makes Convert throw.
 					double factor = Convert.ToUInt32(transparency.Value, 16) / 255d;
 
-					PXC.OXC components = PXC.J(result);
-					components.F = components.F * factor;
-					result = PXC.K(components);
+					PQC.HSLColor components = PQC.ColorToHSL(result);
+					components.L = components.L * factor;
+					result = PQC.HSLToColor(components);
 				}
 			}
 
@@ -139,13 +139,13 @@ namespace A {
 					// adjustments can apply to one colour.
 					double factor = Convert.ToUInt32(alpha.Value, 16) / 255d;
 
-					PXC.OXC components = PXC.J(result);
-					components.G(false);
+					PQC.HSLColor components = PQC.ColorToHSL(result);
+					components.ChangeFormat(false);
 					// Blends towards full: with factor 0.5 a component of 0.4 becomes 0.4 * 0.5 +
 					// 0.5 = 0.7, and factor 0 gives 1.
-					components.F = components.F * factor + (1 - factor);
-					components.G(true);
-					result = PXC.K(components);
+					components.L = components.L * factor + (1 - factor);
+					components.ChangeFormat(true);
+					result = PQC.HSLToColor(components);
 				}
 			}
 
@@ -166,11 +166,11 @@ namespace A {
 					// by 255, so 127.5 gives a factor of 0.5.
 					double factor = ((DocumentFormat.OpenXml.DoubleValue)alpha).Value / 255d;
 
-					PXC.OXC components = PXC.J(result);
-					components.G(false);
-					components.F = components.F * factor + (1 - factor);
-					components.G(true);
-					result = PXC.K(components);
+					PQC.HSLColor components = PQC.ColorToHSL(result);
+					components.ChangeFormat(false);
+					components.L = components.L * factor + (1 - factor);
+					components.ChangeFormat(true);
+					result = PQC.HSLToColor(components);
 				}
 			}
 
@@ -259,20 +259,20 @@ namespace A {
                         if (color.Tint.HasValue) {
                             double tint = color.Tint.Value;
                             if (tint != 0) {
-                                PXC.OXC components = PXC.J(result);
+                                PQC.HSLColor components = PQC.ColorToHSL(result);
                                 // A negative tint darkens: with tint -0.25 a component of 200
                                 // becomes 150.
                                 if (tint < 0) {
-                                    components.F = components.F * (1 + tint);
+                                    components.L = components.L * (1 + tint);
                                 }
                                 else {
                                     if (tint > 0) {
                                         // A positive tint lightens towards 255: with tint 0.25 a
                                         // component of 100 becomes 100 * 0.75 + 63.75 = 138.75.
-                                        components.F = components.F * (1 - tint) + (255 - 255 * (1 - tint));
+                                        components.L = components.L * (1 - tint) + (255 - 255 * (1 - tint));
                                     }
                                 }
-                                result = PXC.K(components);
+                                result = PQC.HSLToColor(components);
                             }
                         }
                     }

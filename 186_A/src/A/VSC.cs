@@ -83,7 +83,7 @@ namespace A
                 levelCounters[properties.NumberingStyle.CurrentLevelIndex]--;
                 return;
             }
-            numbering.M(levelCounters, text, context);
+            numbering.M(paragraph, text, context);
             previousLevel = properties.NumberingStyle.CurrentLevelIndex;
         }
 

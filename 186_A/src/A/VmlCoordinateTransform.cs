@@ -104,11 +104,11 @@ namespace A {
                 if (!string.IsNullOrEmpty((string)value)) {
                     NQC style = new NQC((string)value);
 
-                    double left = style.K;
-                    double top = style.L;
+                    double left = style.Left;
+                    double top = style.Top;
 
-                    double width = style.D;
-                    double height = style.E;
+                    double width = style.Width;
+                    double height = style.Height;
 
                     // Null is returned only when both width and height are non-positive; one zero
                     // dimension still yields a rectangle.
@@ -128,9 +128,9 @@ namespace A {
 			if (value != null) {
 				if (!string.IsNullOrEmpty((string)value)) {
 					NQC style = new NQC(null);
-					style.C.Add(JZC.B(4124), (string)value);
+					style.Properties.Add(JZC.B(4124), (string)value);
 
-					return style.I;
+					return style.CoordOrigin;
 				}
 			}
 
@@ -142,9 +142,9 @@ namespace A {
 			if (value != null) {
 				if (!string.IsNullOrEmpty((string)value)) {
 					NQC style = new NQC(null);
-					style.C.Add(JZC.B(4023), (string)value);
+					style.Properties.Add(JZC.B(4023), (string)value);
 
-					return style.H;
+					return style.CoordSize;
 				}
 			}
 
@@ -154,7 +154,7 @@ namespace A {
 		private static bool EndsCoordinateChain(string value) {
 			NQC style = new NQC(value);
 
-			return style.F;
+			return style.HasWidthUnit;
 		}
 
 		/// <summary>

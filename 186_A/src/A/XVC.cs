@@ -191,12 +191,12 @@ namespace A
                             // producing pages that never advance.
                             if (value.Width < minimumSize.Width)
                             {
-                                throw new LRC.IGExcelPaginationException(string.Format(JZC.B(3299), minimumSize.Width));
+                                throw new ExcelPagination.IGExcelPaginationException(string.Format(JZC.B(3299), minimumSize.Width));
                             }
 
                             if (value.Height < minimumSize.Height)
                             {
-                                throw new LRC.IGExcelPaginationException(string.Format(JZC.B(3426), minimumSize.Height));
+                                throw new ExcelPagination.IGExcelPaginationException(string.Format(JZC.B(3426), minimumSize.Height));
                             }
 
                             Settings.UserPageSize = new AWC.YVC<double, double>(value.Width, value.Height);
@@ -374,6 +374,18 @@ namespace A
 
             return sheet.S( explicitPageSize );
         }
+
+        /// <summary>
+        /// Gets or sets how many pages one run holds, set by S from the page order (pages down a column band,
+        /// or across a row band).
+        /// </summary>
+        internal int PagesRunLength
+        {
+            get { return pagesRunLength; }
+            set { pagesRunLength = value; }
+        }
+
+        private int pagesRunLength;
 
         internal override RPC[] S( bool explicitPageSize )
         {

@@ -8,6 +8,16 @@ namespace IGPowerpoint
         /// </summary>
         internal static readonly byte[] A;
 
+        // Named entries of the table (an element name and its namespace for a styled text node, two
+        // style-attribute names). The table is not in the files and no offset for them is in the
+        // files: the table's loader would set them, so reading them stops at JZC's start, like every
+        // B look-up.
+        internal static readonly string ALC;
+        internal static readonly string IRC;
+        internal static readonly string JRC;
+        internal static readonly string KRC;
+        internal static readonly string LRC;
+
         static JZC()
         {
             if (A == null)

@@ -38,7 +38,7 @@ namespace IGPowerpoint
         public QMC(Formulas formulas, NQC parent)
         {
             // Adjust values come from the parent shape and stay null when there is no parent.
-            this.mdbl_adjustValues = parent != null ? parent.Z : null;
+            this.mdbl_adjustValues = parent != null ? parent.ClipRect : null;
             this.mlist_formulas = new List<KeyValuePair<string, string[]>>();
             this.mdictIdentifiers = new Dictionary<string, object>();
 
@@ -341,18 +341,18 @@ namespace IGPowerpoint
             }
             else if (string.Compare(arg, JZC.B(879), StringComparison.OrdinalIgnoreCase) == 0)
             {
-                // Without a value in H, both this operand and the next fall back to 1000.
-                return this.nrefObject.H.HasValue ? (double?)this.nrefObject.H.Value.Width : (double?)1000.0;
+                // Without a value in CoordSize, both this operand and the next fall back to 1000.
+                return this.nrefObject.CoordSize.HasValue ? (double?)this.nrefObject.CoordSize.Value.Width : (double?)1000.0;
             }
             else if (string.Compare(arg, JZC.B(890), StringComparison.OrdinalIgnoreCase) == 0)
             {
-                return this.nrefObject.H.HasValue ? (double?)this.nrefObject.H.Value.Height : (double?)1000.0;
+                return this.nrefObject.CoordSize.HasValue ? (double?)this.nrefObject.CoordSize.Value.Height : (double?)1000.0;
             }
             else if (string.Compare(arg, JZC.B(903), StringComparison.OrdinalIgnoreCase) == 0)
             {
-                var xleft = this.nrefObject.V;
-                // When W is set, a non-positive V is raised to 1.0.
-                if (this.nrefObject.W && xleft <= 0)
+                var xleft = this.nrefObject.StrokeWeight;
+                // When ClipToBounds is set, a non-positive StrokeWeight is raised to 1.0.
+                if (this.nrefObject.ClipToBounds && xleft <= 0)
                 {
                     xleft = 1.0;
                 }
@@ -361,11 +361,11 @@ namespace IGPowerpoint
             }
             else if (string.Compare(arg, JZC.B(932), StringComparison.OrdinalIgnoreCase) == 0)
             {
-                return this.nrefObject.D;
+                return this.nrefObject.Width;
             }
             else if (string.Compare(arg, JZC.B(953), StringComparison.OrdinalIgnoreCase) == 0)
             {
-                return this.nrefObject.E;
+                return this.nrefObject.Height;
             }
             else
             {

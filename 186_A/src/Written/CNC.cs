@@ -7,7 +7,9 @@
 // whether arcs sweep counter-clockwise (an odd number of mirror flips in the transform turns them around).
 // The subclasses set the text area (V, an EPC inset) and read guides as points in the frame (X, Y: the
 // frame's left or top plus the evaluated guide) and the shape's rotation (Z: the rotations in the transform,
-// summed modulo 360), as in the readable build. HQC takes the figures through W.
+// summed modulo 360), as in the readable build; a custom geometry (TWC) also reads the frame's unrotated
+// top-left corner (StartX, StartY) and the end point of an arc on the ellipse inscribed in the frame
+// (EllipticalArcEndPoint, the readable build's Cos). HQC takes the figures through W.
 namespace A
 {
     using System.Collections.Generic;
@@ -26,6 +28,10 @@ namespace A
             this.LineStyle = lineStyle;
             this.Width = shape.BoundingBox.H;
             this.Height = shape.BoundingBox.I;
+            // The frame's left and top as if the shape had not been rotated (the readable build's
+            // StartX and StartY).
+            this.StartX = shape.BoundingBox.F;
+            this.StartY = shape.BoundingBox.G;
             this.Formula = new TRC(this.Width, this.Height);
 
             double mirror = 1;
@@ -48,6 +54,10 @@ namespace A
         protected double Width { get; private set; }
 
         protected double Height { get; private set; }
+
+        protected double StartX { get; private set; }
+
+        protected double StartY { get; private set; }
 
         protected TRC Formula { get; private set; }
 
@@ -82,12 +92,12 @@ namespace A
 
         protected double X(string guide)
         {
-            return Shape.BoundingBox.F + Formula.E(guide);
+            return StartX + Formula.E(guide);
         }
 
         protected double Y(string guide)
         {
-            return Shape.BoundingBox.G + Formula.E(guide);
+            return StartY + Formula.E(guide);
         }
 
         protected double Z()
@@ -98,6 +108,18 @@ namespace A
                 sum = (sum + rotation.Angle) % 360;
             }
             return sum;
+        }
+
+        /// <summary>
+        /// The point at the given angle (degrees) on the ellipse with radii radiusX and radiusY that is
+        /// inscribed from the frame's top-left corner: at 0 degrees with radiusX 10 it is StartX + 20, the
+        /// right edge (the readable build's Cos).
+        /// </summary>
+        protected void EllipticalArcEndPoint(double degrees, double radiusX, double radiusY, out double x, out double y)
+        {
+            double radians = degrees * System.Math.PI / 180;
+            x = this.StartX + radiusX + radiusX * System.Math.Cos(radians);
+            y = this.StartY + radiusY + radiusY * System.Math.Sin(radians);
         }
 
         private static IEnumerable<T> Transforms<T>(Transform transform) where T : Transform

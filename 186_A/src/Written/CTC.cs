@@ -1,7 +1,9 @@
 // Written from its callers (part 186): no file of the part holds this class. It is a slide's colour map
 // (JYC.L): made for the presentation context, filled from the slide master (N) and overridden by a layout's
 // or slide's colour mapping (O); a shape's colours and fills are resolved through it. How the theme and
-// mapping are read is in no file, so N, O and S stop with an error.
+// mapping are read is in no file, so N, O, S, T (the theme entry of a scheme colour, which XWC reads
+// through its IB) and the theme's line style (Q) and fill (R) at an index stop with an
+// error.
 namespace A
 {
     using DocumentFormat.OpenXml.Packaging;
@@ -26,6 +28,24 @@ namespace A
         public void O(DocumentFormat.OpenXml.Drawing.OverrideColorMapping mapping)
         {
             ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+        }
+
+        public DocumentFormat.OpenXml.Drawing.Color2Type T(DocumentFormat.OpenXml.Drawing.SchemeColorValues schemeColor)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+            return null;
+        }
+
+        public ZYC Q(uint index)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+            return null;
+        }
+
+        public ElementFill R(uint index)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+            return null;
         }
 
         public ElementFill S()

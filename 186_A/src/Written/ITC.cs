@@ -1,7 +1,10 @@
 // Written from its callers (part 186): no file of the part holds this class. It is a worksheet cell in the
 // Excel build's element model (COC.Cells; JTC, a merged range, derives from it): made for a grid column of a
-// row on a page (NE, from the sheet's w:c or empty), holding its text paragraph (Content, an LTC) and its
-// cell reference (Reference); the cell's borders, fill and other look are kept in its style under FB, IB, JB
+// row on a page (NE, from the sheet's w:c or empty), holding its text paragraph (Content, an LTC), its
+// cell reference (Reference), its Open XML cell (OpenXmlCell) and its row (Parent); the text spill of a row
+// (COC.H) reads whether a cell's content may spill (KE) and whether a cell stops a spill (JE), marks the
+// shared edges of its border set (Border, an EOC) and points a covered cell at the cell that spills into
+// it (MasterCell). The cell's borders, fill and other look are kept in its style under FB, IB, JB
 // and KB. Those are registered under names from the part's hidden string table, which stays unread, and how
 // a cell is read and drawn is in no file, so those members stop with an error naming what is missing.
 namespace A
@@ -29,6 +32,18 @@ namespace A
         public LTC Content { get; set; }
 
         public WOC Reference { get; set; }
+
+        public Cell OpenXmlCell { get; set; }
+
+        public COC Parent { get; set; }
+
+        public bool KE { get; set; }
+
+        public bool JE { get; set; }
+
+        public EOC Border { get; set; }
+
+        public ITC MasterCell { get; set; }
 
         private static DependencyProperty Unregistered()
         {

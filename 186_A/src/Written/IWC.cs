@@ -19,6 +19,7 @@ namespace A
         DecimalZero,
         DecimalHalfWidth,
         DecimalFullWidth,
+        DecimalFullWidth2,
         DecimalEnclosedCircle,
         DecimalEnclosedFullstop,
         DecimalEnclosedParen,

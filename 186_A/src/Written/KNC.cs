@@ -1,7 +1,8 @@
 // Written from its callers (part 186): no file of the part holds this class. It is the Excel build's border
 // edge, held by the cell's border set (EOC) and by the merged-range set (IOC): V reads it from an Open XML
 // spreadsheet border element (V() gives an empty edge), Y copies it, Q and L are the flag and the width that
-// IOC.L's merge compares, W emits an edge's drawing. How an edge is read and drawn is in no file, so those
+// IOC.L's merge compares, M and N are the edge's space and width that a paragraph's spacing adds up (DXRC) and
+// that grow a box (IOC.N, EOC.Inflate), S marks an edge shared with a cell that text spills into (COC.H), W emits an edge's drawing. How an edge is read and drawn is in no file, so those
 // members stop with an error.
 namespace A
 {
@@ -18,6 +19,12 @@ namespace A
 
         public double L { get; set; }
 
+        public double M { get; set; }
+
+        public double N { get; set; }
+
+        public bool S { get; set; }
+
         public static KNC V()
         {
             return new KNC();
@@ -31,7 +38,7 @@ namespace A
 
         public KNC Y()
         {
-            return new KNC { Q = Q, L = L };
+            return new KNC { Q = Q, L = L, M = M, N = N, S = S };
         }
 
         public static void W(KNC border, IGBorderEdgeType edge, VCD element, VCD firstInline, NPD target, string id, List<LMC> elements, KNC before, KNC after, KNC joinBefore, KNC joinAfter)

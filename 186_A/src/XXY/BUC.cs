@@ -68,10 +68,10 @@ namespace XXY
                 }
             }
 
-            props.Z(NopiRunElement.R, ref this.baseline);
+            props.Z(NopiRunElement.BaselineAlignmentProperty, ref this.baseline);
             bool colorFound = props.Z(NopiTextElement.ForegroundProperty, ref this.foreground);
 
-            bool decorationsFound = props.Z(NopiRunElement.S, ref this.textDecorations);
+            bool decorationsFound = props.Z(NopiRunElement.TextDecorationsProperty, ref this.textDecorations);
             bool typefaceFound = false;
             // Each typeface part starts from the default typeface, so any part that props does not
             // set keeps its default when the typeface is rebuilt.

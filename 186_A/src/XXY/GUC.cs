@@ -101,9 +101,9 @@ namespace XXY
             }
 
             // Force position to be fixed relative to top-left margin corner
-            if (this.Attributes.J == NQC.MQC.C)
+            if (this.Attributes.Position == NQC.PositionMode.Absolute)
             {
-                // Other values of J leave HasFixedPosition as it was.
+                // Other values of Position leave HasFixedPosition as it was.
                 this.Shape.HasFixedPosition = true;
             }
         }
@@ -118,8 +118,8 @@ namespace XXY
             // under their own keys.
             NQC list = new NQC((string)this.group.Style);
 
-            list.C.Add(JZC.B(4023), (string)this.group.CoordinateSize);
-            list.C.Add(JZC.B(4124), (string)this.group.CoordinateOrigin);
+            list.Properties.Add(JZC.B(4023), (string)this.group.CoordinateSize);
+            list.Properties.Add(JZC.B(4124), (string)this.group.CoordinateOrigin);
 
             return list;
         }

@@ -1254,7 +1254,7 @@ namespace Drarivan.ImagXpressSdk
                             stylePack.Setters.Add(RSC.F(XB, FlowDirection.LeftToRight));
                             break;
                         case TextDirectionValues.BottomToTopLeftToRight:
-                        case TextDirectionValues.LeftToRightTopToBottomRotated:
+                        case TextDirectionValues.LefttoRightTopToBottomRotated:
                             stylePack.Setters.Add(RSC.F(XB, FlowDirection.RightToLeft));
                             break;
                     }

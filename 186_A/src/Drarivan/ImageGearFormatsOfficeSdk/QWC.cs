@@ -49,7 +49,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
 
             ppcg.NativeGroupFrame();
 
-            return ppcg.NativeFrame;
+            return ppcg.Y;
         }
 
         /// <summary>
@@ -66,7 +66,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 name = groupShapeElement.NonVisualGroupShapeProperties.NonVisualDrawingProperties.Name;
                 if (!string.IsNullOrEmpty(name))
                 {
-                    NativeFrame.Name = name;
+                    Y.Name = name;
                 }
             }
 
@@ -82,76 +82,76 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 {
                     // While a layout is loading, placeholder elements are skipped; otherwise every
                     // element is added.
-                    if (!PCS.IsLayoutLoading || !WQC.NativeLayout((DocumentFormat.OpenXml.Presentation.Shape)element))
+                    if (!AB.IsLayoutLoading || !WQC.NativeLayout((DocumentFormat.OpenXml.Presentation.Shape)element))
                     {
                         HQC pptn = WQC.NativeShapeFrame((DocumentFormat.OpenXml.Presentation.Shape)element,
-                                                                       PCS, transformInfo);
+                                                                       AB, transformInfo);
 
                         // When the child has a layout frame, that frame is added before the shape
                         // frame so it sits beneath it.
-                        if (pptn.Layout != null)                        
+                        if (pptn.Z != null)                        
                         {
-                            NativeFrame.AddParentFrame(pptn.Layout);
-                            NativeFrame.AddParentFrame(pptn.NativeFrame);
+                            Y.AddParentFrame(pptn.Z);
+                            Y.AddParentFrame(pptn.Y);
                         }
                         else
                         {
-                            NativeFrame.AddParentFrame(pptn.NativeFrame);
+                            Y.AddParentFrame(pptn.Y);
                         }
                     }
                 }
 
                 else if (element is DocumentFormat.OpenXml.Presentation.GroupShape)
                 {
-                    if (!PCS.IsLayoutLoading || 
+                    if (!AB.IsLayoutLoading || 
                         !NativeGroupProperties((DocumentFormat.OpenXml.Presentation.GroupShape)element))
                     {
                         // Nested groups recurse with this group's transform as their parent
                         // transform.
                         YUC pptnf = NativeGroupFrame(
                                                      element as DocumentFormat.OpenXml.Presentation.GroupShapeType,
-                                                     PCS,
+                                                     AB,
                                                      transformInfo
                                                     );
 
-                        NativeFrame.AddParentFrame(pptnf);
+                        Y.AddParentFrame(pptnf);
                     }
                 }
 
                 else if (element is DocumentFormat.OpenXml.Presentation.Picture)
                 {
-                    if (!PCS.IsLayoutLoading ||
+                    if (!AB.IsLayoutLoading ||
                         !IQC.NativeLayout((DocumentFormat.OpenXml.Presentation.Picture)element))
                     {
                         YUC pptno = IQC.NativeImageFrame((DocumentFormat.OpenXml.Presentation.Picture)element,
-                                                          PCS, transformInfo);
-                        NativeFrame.AddParentFrame(pptno);
+                                                          AB, transformInfo);
+                        Y.AddParentFrame(pptno);
                     }
                 }
 
                 else if (element is DocumentFormat.OpenXml.Presentation.ConnectionShape)
                 {
-                    if (!PCS.IsLayoutLoading ||
+                    if (!AB.IsLayoutLoading ||
                         !CZC.NativeLayout((DocumentFormat.OpenXml.Presentation.ConnectionShape)element))
                     {
 
                         YUC pptnfc = CZC.NativeShapeFrame((DocumentFormat.OpenXml.Presentation.ConnectionShape)element,
-                                                           PCS, transformInfo);
+                                                           AB, transformInfo);
 
-                        NativeFrame.AddParentFrame(pptnfc);
+                        Y.AddParentFrame(pptnfc);
                     }
                 }
 
                 else if (element is DocumentFormat.OpenXml.Presentation.GraphicFrame)
                 {
-                    if (!PCS.IsLayoutLoading || 
+                    if (!AB.IsLayoutLoading || 
                         !SUC.NativeLayout((DocumentFormat.OpenXml.Presentation.GraphicFrame)element))
                     {
                         YUC pptogf =
                             SUC.NativeTableFrame(
-                                                  element as DocumentFormat.OpenXml.Presentation.GraphicFrame, PCS,
+                                                  element as DocumentFormat.OpenXml.Presentation.GraphicFrame, AB,
                                                   transformInfo);
-                        NativeFrame.AddParentFrame(pptogf);
+                        Y.AddParentFrame(pptogf);
                     }
                 }
             }
@@ -176,12 +176,12 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
 
                 // The location is set from the transform before the bounding box values are copied
                 // over.
-                NativeBoundingBoxLocation(transformInfo);
+                GB(transformInfo);
 
-                NativeFrame.BoundingBox.Height = transformInfo.BoundingBox.Height;
-                NativeFrame.BoundingBox.Width = transformInfo.BoundingBox.Width;
-                NativeFrame.BoundingBox.X = transformInfo.BoundingBox.X;
-                NativeFrame.BoundingBox.Y = transformInfo.BoundingBox.Y;
+                Y.BoundingBox.I = transformInfo.BoundingBox.Height;
+                Y.BoundingBox.H = transformInfo.BoundingBox.Width;
+                Y.BoundingBox.F = transformInfo.BoundingBox.X;
+                Y.BoundingBox.G = transformInfo.BoundingBox.Y;
             }
         }
     }

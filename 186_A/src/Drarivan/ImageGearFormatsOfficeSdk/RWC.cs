@@ -46,41 +46,41 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
             Formula.D("_x0003Right", "_x00038 + wd2");
             Formula.D("_x0003Bottom", "hd2 + _x00031");
 
-            double Left = GetX("l");
-            double Right = GetX("r");
-            double Top = GetY("t");
-            double Bottom = GetY("b");
-            double _x00034X = GetX("_x00034");
-            double _x00035X = GetX("_x00035");
-            double _x00033Y = GetY("_x00033");
-            double _x00034Y = GetY("_x00034");
-            double _x00032Y = GetY("_x00032");
-            double _x00033X = GetX("_x00033");
-            double _x00036Y = GetY("_x00036");
-            double _x00031X = GetX("_x00031");
+            double Left = X("l");
+            double Right = X("r");
+            double Top = Y("t");
+            double Bottom = Y("b");
+            double _x00034X = X("_x00034");
+            double _x00035X = X("_x00035");
+            double _x00033Y = Y("_x00033");
+            double _x00034Y = Y("_x00034");
+            double _x00032Y = Y("_x00032");
+            double _x00033X = X("_x00033");
+            double _x00036Y = Y("_x00036");
+            double _x00031X = X("_x00031");
 
             // Used to scale the binding element
-            BE.Left = BE.Top = Formula.E("_x0003Left");
-            BE.Right = Width - Formula.E("_x0003Right");
-            BE.Bottom = this.Height - Formula.E("_x0003Bottom");
+            V.Left = V.Top = Formula.E("_x0003Left");
+            V.Right = Width - Formula.E("_x0003Right");
+            V.Bottom = this.Height - Formula.E("_x0003Bottom");
 
             // Create the NativeControl
-            GVC nativeControl = GVC.CreateNativeControl(Shape.BindingElement, "CommandView_1");
+            GVC nativeControl = GVC.HE(Shape.BindingElement, "CommandView_1");
             nativeControl.IsClosed = true;
 
-            nativeControl.Begin();
-            nativeControl.MoveTo(_x00034X, Top, true);
-            nativeControl.LineTo(_x00035X, Top, true);
-            nativeControl.LineTo(Right, _x00033Y, true);
-            nativeControl.LineTo(Right, _x00032Y, true);
-            nativeControl.LineTo(_x00031X, Bottom, true);
-            nativeControl.LineTo(_x00033X, Bottom, true);
-            nativeControl.LineTo(Left, _x00036Y, true);
-            nativeControl.LineTo(Left, _x00034Y, true);
-            // The path is closed before End applies the shape transform.
-            bool scaleResult = nativeControl.End(ShapeTransform);
-            nativeControl.Complete();
-            nativeControl.Flush();
+            nativeControl.EF();
+            nativeControl.TC(_x00034X, Top, true);
+            nativeControl.HF(_x00035X, Top, true);
+            nativeControl.HF(Right, _x00033Y, true);
+            nativeControl.HF(Right, _x00032Y, true);
+            nativeControl.HF(_x00031X, Bottom, true);
+            nativeControl.HF(_x00033X, Bottom, true);
+            nativeControl.HF(Left, _x00036Y, true);
+            nativeControl.HF(Left, _x00034Y, true);
+            // The path is closed before GF applies the shape transform.
+            bool scaleResult = nativeControl.GF(ShapeTransform);
+            nativeControl.FF();
+            nativeControl.QC();
 
             NopiPathItem path = new NopiPathItem(nativeControl, true, (DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm));
 

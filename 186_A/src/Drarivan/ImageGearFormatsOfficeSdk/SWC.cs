@@ -53,36 +53,36 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
             Formula.D("_x00033BottomDec",
                                "_x0003Bottom + _x00031");
 
-            double Left = GetX("l");
-            double Right = GetX("r");
-            double Top = GetY("t");
-            double Bottom = GetY("b");
-            double _x00032RightDec = GetX("_x00032RightDec");
-            double _x00031BottomDec = GetY("_x00031BottomDec");
-            double _x00032BottomDec = GetY("_x00032BottomDec");
-            double _x00031Top = GetY("_x00031Top");
+            double Left = X("l");
+            double Right = X("r");
+            double Top = Y("t");
+            double Bottom = Y("b");
+            double _x00032RightDec = X("_x00032RightDec");
+            double _x00031BottomDec = Y("_x00031BottomDec");
+            double _x00032BottomDec = Y("_x00032BottomDec");
+            double _x00031Top = Y("_x00031Top");
 
             // Used to scale the binding element
-            BE.Left = Formula.E("l");
-            BE.Top = Formula.E("_x00031BottomDec");
-            BE.Right = Width - Formula.E("_x00033BottomDec");
-            BE.Bottom = this.Height - Formula.E("_x00032BottomDec");
+            V.Left = Formula.E("l");
+            V.Top = Formula.E("_x00031BottomDec");
+            V.Right = Width - Formula.E("_x00033BottomDec");
+            V.Bottom = this.Height - Formula.E("_x00032BottomDec");
 
             // Create the NativeControl
-            GVC nativeControl = GVC.CreateNativeControl(Shape.BindingElement, "WaveBanner");
+            GVC nativeControl = GVC.HE(Shape.BindingElement, "WaveBanner");
             nativeControl.IsClosed = true;
 
-            nativeControl.Begin();
-            nativeControl.MoveTo(Left, _x00031BottomDec, true);
-            nativeControl.LineTo(_x00032RightDec, _x00031BottomDec, true);
-            nativeControl.LineTo(_x00032RightDec, Top, true);
-            nativeControl.LineTo(Right, _x00031Top, true);
-            nativeControl.LineTo(_x00032RightDec, Bottom, true);
-            nativeControl.LineTo(_x00032RightDec, _x00032BottomDec, true);
-            nativeControl.LineTo(Left, _x00032BottomDec, true);
-            bool scaleResult = nativeControl.End(ShapeTransform);
-            nativeControl.Complete();
-            nativeControl.Flush();
+            nativeControl.EF();
+            nativeControl.TC(Left, _x00031BottomDec, true);
+            nativeControl.HF(_x00032RightDec, _x00031BottomDec, true);
+            nativeControl.HF(_x00032RightDec, Top, true);
+            nativeControl.HF(Right, _x00031Top, true);
+            nativeControl.HF(_x00032RightDec, Bottom, true);
+            nativeControl.HF(_x00032RightDec, _x00032BottomDec, true);
+            nativeControl.HF(Left, _x00032BottomDec, true);
+            bool scaleResult = nativeControl.GF(ShapeTransform);
+            nativeControl.FF();
+            nativeControl.QC();
 
             // This shape possesses only 1 path
             NopiPathItem path = new NopiPathItem(nativeControl, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm);

@@ -85,22 +85,22 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 {
                     // The scale factors still hold the values of the previous call here, since
                     // they are set inside the path loop below; on the first call they are zero.
-                    BE.Left = signVariable1 * Formula.E(textRectangle.Left.Value);
+                    V.Left = signVariable1 * Formula.E(textRectangle.Left.Value);
                 }
 
                 if (textRectangle.Top != null)
                 {
-                    BE.Top = signVariable2 * Formula.E(textRectangle.Top.Value);
+                    V.Top = signVariable2 * Formula.E(textRectangle.Top.Value);
                 }
 
                 if (textRectangle.Right != null)
                 {
-                    BE.Right = signVariable1 * Formula.E(textRectangle.Right.Value);
+                    V.Right = signVariable1 * Formula.E(textRectangle.Right.Value);
                 }
 
                 if (textRectangle.Bottom != null)
                 {
-                    BE.Bottom = signVariable2 * Formula.E(textRectangle.Bottom.Value);
+                    V.Bottom = signVariable2 * Formula.E(textRectangle.Bottom.Value);
                 }
             }
 
@@ -166,10 +166,10 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
 
         private GVC CreateNativePath(DocumentFormat.OpenXml.Drawing.Path p)
         {
-            GVC nc = GVC.CreateNativeControl(Shape.BindingElement, "CustomPath_1");
+            GVC nc = GVC.HE(Shape.BindingElement, "CustomPath_1");
 
             // The same rotation is used for every arc in this path.
-            double rotation = GetRotationAngle();
+            double rotation = Z();
 
             foreach (OpenXmlElement element in ((OpenXmlCompositeElement)p).Elements())
             {
@@ -180,7 +180,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 {
                     double x = NativeControlX(((DocumentFormat.OpenXml.Drawing.MoveTo)element).Point.X);
                     double y = NativeControlY(((DocumentFormat.OpenXml.Drawing.MoveTo)element).Point.Y);
-                    nc.MoveTo(x, y, true);
+                    nc.TC(x, y, true);
                 }
 
                 /// 
@@ -190,7 +190,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 {
                     double x = NativeControlX(((DocumentFormat.OpenXml.Drawing.LineTo)element).Point.X);
                     double y = NativeControlY(((DocumentFormat.OpenXml.Drawing.LineTo)element).Point.Y);
-                    nc.LineTo(x, y, true);
+                    nc.HF(x, y, true);
                 }
 
                 /// 
@@ -212,7 +212,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                         double x2 = NativeControlX(Points[1].X);
                         double y2 = NativeControlY(Points[1].Y);
 
-                        nc.QuadraticTo(x1, y1, x2, y2, true);
+                        nc.JF(x1, y1, x2, y2, true);
                     }
                 }
 
@@ -257,7 +257,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
 
                     // The end point is taken from the angle where the swing finishes.
                     EllipticalArcEndPoint(st_angle + swAngle, Wr, HRadius, out endX, out endY);
-                    nc.ArcTo(Wr, HRadius, rotation, false, true, endX, endY, true);
+                    nc.KF(Wr, HRadius, rotation, false, true, endX, endY, true);
                 }
 
                 ///
@@ -271,9 +271,9 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 }
             }
 
-            nc.End(ShapeTransform);
-            nc.Complete();
-            nc.Flush();
+            nc.GF(ShapeTransform);
+            nc.FF();
+            nc.QC();
 
             return nc;
         }

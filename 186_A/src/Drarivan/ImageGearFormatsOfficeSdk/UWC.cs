@@ -167,7 +167,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 return;
             }
 
-            TVC listParaIndent = listParaProps.NativeParaProperties(YPC.Indent);
+            TVC listParaIndent = listParaProps.Y(YPC.HB);
             if (listParaIndent != null)
             {
                 AOC listInd = listParaIndent.Value as AOC;
@@ -178,13 +178,13 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                     if (listInd.FirstLine.Value < 0d)
                     {
                         TVC paraIndent =
-                            paraProps.NativeParaProperties(YPC.Indent);
+                            paraProps.Y(YPC.HB);
                         if (paraIndent != null)
                         {
                             AOC ind = paraIndent.Value as AOC;
                             if (ind.FirstLine == null)
                             {
-                                paraIndent = paraProps.NativeParaProperties(JQC.IndentationSpecialS);
+                                paraIndent = paraProps.Y(JQC.IndentationSpecialS);
                                 // When the paragraph sets no first line but has a nonzero special
                                 // offset, the list first line is cleared so the paragraph value
                                 // applies.

@@ -33,9 +33,9 @@ namespace Drarivan.OfficeKnowledge
         {
             base.Y();
 
-            System.Windows.Media.Color fillColor = (System.Windows.Media.Color)(Attributes.T ?? System.Windows.Media.Colors.White);
-            System.Windows.Media.Color strokeColor = (System.Windows.Media.Color)(Attributes.U ?? System.Windows.Media.Colors.Black);
-            double strokeWeight = Attributes.V;
+            System.Windows.Media.Color fillColor = (System.Windows.Media.Color)(Attributes.FillColor ?? System.Windows.Media.Colors.White);
+            System.Windows.Media.Color strokeColor = (System.Windows.Media.Color)(Attributes.StrokeColor ?? System.Windows.Media.Colors.Black);
+            double strokeWeight = Attributes.StrokeWeight;
 
             // A stroked rectangle, including one where Stroked is not specified, is drawn at least
             // 1 unit wide. An explicit zero weight on an unstroked rectangle leaves the outline
@@ -65,7 +65,7 @@ namespace Drarivan.OfficeKnowledge
 
             // Fixed positioning applies only when there is no base element or the base shape is
             // itself fixed.
-            if (Attributes.J == NQC.MQC.C)
+            if (Attributes.Position == NQC.PositionMode.Absolute)
             {
                 if (BaseElement == null || BaseElement.Shape.HasFixedPosition)
                 {
@@ -83,13 +83,13 @@ namespace Drarivan.OfficeKnowledge
             NQC attributes = new NQC((string)Element.Style);
 
             // The coordinate size and origin are added here, and may be added again in
-            // AddCoordinateAttributes. Repeated keys depend on how NQC.C handles duplicate Add
+            // AddCoordinateAttributes. Repeated keys depend on how NQC.Properties handles duplicate Add
             // calls.
-            attributes.C.Add(Strings.VB, (string)Element.CoordinateSize);
-            attributes.C.Add(Strings.cc, (string)Element.CoordinateOrigin);
-            attributes.C.Add(Strings.DB, (string)Element.FillColor);
-            attributes.C.Add(Strings.EB, (string)Element.StrokeColor);
-            attributes.C.Add(Strings.hB, (string)Element.StrokeWeight);
+            attributes.Properties.Add(Strings.VB, (string)Element.CoordinateSize);
+            attributes.Properties.Add(Strings.cc, (string)Element.CoordinateOrigin);
+            attributes.Properties.Add(Strings.DB, (string)Element.FillColor);
+            attributes.Properties.Add(Strings.EB, (string)Element.StrokeColor);
+            attributes.Properties.Add(Strings.hB, (string)Element.StrokeWeight);
 
             AddCoordinateAttributes(attributes);
 
@@ -104,20 +104,20 @@ namespace Drarivan.OfficeKnowledge
             {
                 if (Element.CoordinateOrigin != null)
                 {
-                    attributes.C.Add(Strings.cc, (string)Element.CoordinateOrigin);
+                    attributes.Properties.Add(Strings.cc, (string)Element.CoordinateOrigin);
                 }
                 else
                 {
-                    attributes.C.Add(Strings.cc, Strings.YB);
+                    attributes.Properties.Add(Strings.cc, Strings.YB);
                 }
 
                 if (Element.CoordinateSize != null)
                 {
-                    attributes.C.Add(Strings.VB, (string)Element.CoordinateSize);
+                    attributes.Properties.Add(Strings.VB, (string)Element.CoordinateSize);
                 }
                 else
                 {
-                    attributes.C.Add(Strings.VB, Strings.bj);
+                    attributes.Properties.Add(Strings.VB, Strings.bj);
                 }
             }
         }

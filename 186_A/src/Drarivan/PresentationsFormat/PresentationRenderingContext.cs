@@ -45,7 +45,7 @@ namespace Drarivan.PresentationsFormat
 			this.PageSize = new Size(816, 1056);
 			// A default tab stop of 36 twips, converted once here so that callers can use the
 			// value directly in drawing units.
-			this.TabStopSize = 36 * TwipsAndEmu.TwipsToDrawingUnits;
+			this.TabStopSize = 36 * YSC.B;
 			// Cell text sits at the top unless a cell or table style says otherwise.
 			this.TableCellAlignment = W.TableVerticalAlignmentValues.Top;
 		}

@@ -274,6 +274,24 @@ namespace Drarivan.PresentationsKnowledge
             }
         }
 
+        /// <summary>
+        /// The left margin, read like MarginTop (callers take it with MarginTop as a shape's position).
+        /// Its key is an entry of the part's hidden string table whose offset no file names: the table
+        /// is not in the files, so the key is left for the table's loader to set and, while it is
+        /// unset, reading the margin stops here.
+        /// </summary>
+        public double MarginLeft
+        {
+            get
+            {
+                if (ms_marginLeftKey == null)
+                    ImageGear.Core.ImGearException.ThrowError(ImageGear.Core.ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The style's left margin key is an entry of the hidden string table at an offset no file names.");
+                if (!m_props.ContainsKey(ms_marginLeftKey))
+                    return 0.0;
+                return ParseString(m_props[ms_marginLeftKey]);
+            }
+        }
+
         public double MarginTop
         {
             get
@@ -832,6 +850,11 @@ namespace Drarivan.PresentationsKnowledge
         #region Fields
 
         private Dictionary<string, string> m_props;
+
+        /// <summary>
+        /// Set by the hidden string table's loader (see MarginLeft); the table is not in the files.
+        /// </summary>
+        private static readonly string ms_marginLeftKey;
 
         #endregion Fields
     }

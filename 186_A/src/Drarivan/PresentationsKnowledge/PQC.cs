@@ -318,6 +318,54 @@ namespace Drarivan.PresentationsKnowledge
         }
         #endregion Static Methods
 
+        #region Compiled names
+        // The compiled files (ROC, ONC, ZRC, SMC, TMC, UMC, QUC, NNC...) call these members by their compiled names;
+        // each one is the readable member above under that name (B is the coefficient, C..G the string readers in
+        // the order above, H the string writers, L the clamp). Written from those callers.
+
+        public static double B
+        {
+            get { return PptToImagingCoef; }
+        }
+
+        /// <summary>
+        /// Points to layout units. ONC reads the page size and margins in twips, divides by 20 (points) and
+        /// multiplies by this; it is the same 96/72 = 4/3 as PptToImagingCoef: a Letter page of 12240 twips gives
+        /// 612 points, and 612 * 4/3 = 816, the default page width in units (8.5 inches at 96 units per inch).
+        /// </summary>
+        public static double TWIP
+        {
+            get { return PptToImagingCoef; }
+        }
+
+        public static double C(string val) { return PointStrToDouble(val); }
+
+        public static XmlLanguage D(string val) { return LanguageFromStr(val); }
+
+        public static double E(string val) { return DoubleFromStr(val); }
+
+        public static int F(string val) { return IntFromStr(val); }
+
+        public static Color G(string str) { return ColorFromStr(str); }
+
+        public static string H(Color c, bool isPpt) { return ColorToStr(c, isPpt); }
+
+        public static string H(FontFamily fontFamily) { return FontFamilyToStr(fontFamily); }
+
+        public static string H(FontStretch fontStrench) { return StretchStr(fontStrench); }
+
+        public static string H(FontStyle fontStyle) { return StyleStr(fontStyle); }
+
+        public static string H(FontWeight fontWeight) { return WeightStr(fontWeight); }
+
+        public static string H(FontCapitals fontCapitals) { return CapitalsStr(fontCapitals); }
+
+        public static string H(FlowDirection val) { return FlowDirectionStr(val); }
+
+        public static double L(double Min, double x, double Max) { return MinMaxVal(Min, x, Max); }
+
+        #endregion Compiled names
+
         #region Static Fields
 
         private static double m_pptToImagingCoef = 4.0 / 3;

@@ -69,9 +69,9 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
                 string edgePath = GetEdgePath();
                 if (!string.IsNullOrEmpty(edgePath))
                 {
-                    switch (Attributes.J)
+                    switch (Attributes.Position)
                     {
-                        case NQC.MQC.C:
+                        case NQC.PositionMode.Absolute:
                         // Apply page offset
                         bool InsertOffsetRtl = Document.AB(Style) == FlowDirection.RightToLeft;
                         if (BaseElement == null)
@@ -87,13 +87,13 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
                         break;
                     }
 
-                    ApplyRotationInHead(Attributes.K, Attributes.L);
+                    ApplyRotationInHead(Attributes.Left, Attributes.Top);
 
                     shapePath = CreateShapePath(edgePath, pathConverter);
                     if (shapePath != null)
                     {
-                        Color lineColor = Attributes.U ?? Colors.Black;
-                        lineWidth = Attributes.V;
+                        Color lineColor = Attributes.StrokeColor ?? Colors.Black;
+                        lineWidth = Attributes.StrokeWeight;
 
                         // A stroked shape is never drawn thinner than one unit, so hairline or
                         // zero weights stay visible.
@@ -110,11 +110,11 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
                             shapePath.EE = lineWidth;
                         }
 
-                        if (Attributes.T != null)
+                        if (Attributes.FillColor != null)
                         {
-                            shapePath.HE = Attributes.T.Value;
+                            shapePath.HE = Attributes.FillColor.Value;
                         }
-                        else if (Attributes.S && shapePath.IsClosed)
+                        else if (Attributes.IsFilled && shapePath.IsClosed)
                         {
                             shapePath.HE = Colors.White;
                         }
@@ -174,7 +174,7 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
             }
 
             // A child of a base element keeps a fixed position only when its parent has one.
-            if (Attributes.J == NQC.MQC.C)
+            if (Attributes.Position == NQC.PositionMode.Absolute)
             {
                 if (BaseElement == null || BaseElement.Shape.HasFixedPosition)
                     Shape.HasFixedPosition = true;
@@ -184,11 +184,11 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
             // box's top-left corner can lie left of or above the unrotated one.
             if (BaseElement == null && _rotateTransform != null)
             {
-                double l = Attributes.M;
-                double t = Attributes.N;
-                double r = l + Attributes.D;
-                double b = t + Attributes.E;
-                // This rebuilds the flip and rotation about the centre of the box at M/N, so the
+                double l = Attributes.MarginLeft;
+                double t = Attributes.MarginTop;
+                double r = l + Attributes.Width;
+                double b = t + Attributes.Height;
+                // This rebuilds the flip and rotation about the centre of the box at MarginLeft/MarginTop, so the
                 // corners below rotate about the same point the layout box uses.
                 ApplyRotationInHead(l, t);
 
@@ -231,11 +231,11 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
         {
             NQC attributes = new NQC((string)_vmlShape.Style);
 
-            attributes.C.Add(JZC.B(4042), (string)_vmlShape.FillColor);
-            attributes.C.Add(JZC.B(4061), (string)_vmlShape.StrokeColor);
-            attributes.C.Add(JZC.B(4084), (string)_vmlShape.StrokeWeight);
+            attributes.Properties.Add(JZC.B(4042), (string)_vmlShape.FillColor);
+            attributes.Properties.Add(JZC.B(4061), (string)_vmlShape.StrokeColor);
+            attributes.Properties.Add(JZC.B(4084), (string)_vmlShape.StrokeWeight);
 
-            attributes.BB((string)_vmlShape.Adjustment, (string)_vmlShapetype?.Adjustment);
+            attributes.SetClipRect((string)_vmlShape.Adjustment, (string)_vmlShapetype?.Adjustment);
             GetCoordSizeAndOrigin(attributes);
             return attributes;
         }
@@ -249,26 +249,26 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
             if (_vmlShape.CoordinateOrigin != null || _vmlShape.CoordinateSize != null)
             {
                 if (_vmlShape.CoordinateOrigin != null)
-                    attributes.C.Add(JZC.B(4124), (string)_vmlShape.CoordinateOrigin);
+                    attributes.Properties.Add(JZC.B(4124), (string)_vmlShape.CoordinateOrigin);
                 else
-                    attributes.C.Add(JZC.B(4124), JZC.B(4147));
+                    attributes.Properties.Add(JZC.B(4124), JZC.B(4147));
 
                 if (_vmlShape.CoordinateSize != null)
-                    attributes.C.Add(JZC.B(4023), (string)_vmlShape.CoordinateSize);
+                    attributes.Properties.Add(JZC.B(4023), (string)_vmlShape.CoordinateSize);
                 else
-                    attributes.C.Add(JZC.B(4023), JZC.B(6567));
+                    attributes.Properties.Add(JZC.B(4023), JZC.B(6567));
             }
             else if (_vmlShapetype != null && (_vmlShapetype.CoordinateOrigin != null || _vmlShapetype.CoordinateSize != null))
             {
                 if (_vmlShapetype.CoordinateOrigin != null)
-                    attributes.C.Add(JZC.B(4124), (string)_vmlShapetype.CoordinateOrigin);
+                    attributes.Properties.Add(JZC.B(4124), (string)_vmlShapetype.CoordinateOrigin);
                 else
-                    attributes.C.Add(JZC.B(4124), JZC.B(4147));
+                    attributes.Properties.Add(JZC.B(4124), JZC.B(4147));
 
                 if (_vmlShapetype.CoordinateSize != null)
-                    attributes.C.Add(JZC.B(4023), (string)_vmlShapetype.CoordinateSize);
+                    attributes.Properties.Add(JZC.B(4023), (string)_vmlShapetype.CoordinateSize);
                 else
-                    attributes.C.Add(JZC.B(4023), JZC.B(6567));
+                    attributes.Properties.Add(JZC.B(4023), JZC.B(6567));
             }
         }
 
@@ -450,17 +450,17 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
             VmlCoordinateTransform pathConverter = new VmlCoordinateTransform(Document.ShapeTypeStorage, _vmlShape.Parent);
 
             Point leftTop = new Point(left, top);
-            Point rightBottom = new Point(leftTop.X + Attributes.D,
-                                            leftTop.Y + Attributes.E);
+            Point rightBottom = new Point(leftTop.X + Attributes.Width,
+                                            leftTop.Y + Attributes.Height);
             Point rotationPoint = new Point((leftTop.X + rightBottom.X) / 2,
                                             (leftTop.Y + rightBottom.Y) / 2);
 
-            // When F is false the centre is converted through the parent's coordinate space before
+            // When HasWidthUnit is false the centre is converted through the parent's coordinate space before
             // use as the pivot.
-            if (!Attributes.F)
+            if (!Attributes.HasWidthUnit)
                 rotationPoint = pathConverter.Transform(rotationPoint);
 
-            string flip = Attributes.X;
+            string flip = Attributes.ReferenceId;
             if (!string.IsNullOrEmpty(flip))
             {
                 if (flip == JZC.B(1))
@@ -480,7 +480,7 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
                 }
             }
 
-            double rotation = Attributes.AB;
+            double rotation = Attributes.Rotation;
             // Rotations of 0.1 degrees or less are treated as none.
             if (Math.Abs(rotation) > 0.1)
                 _rotateTransform = new RotateTransform(rotation, rotationPoint.X, rotationPoint.Y);

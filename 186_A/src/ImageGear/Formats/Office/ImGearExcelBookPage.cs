@@ -106,7 +106,7 @@ namespace ImageGear.Formats.Office
                 // paper size.
                 pages = bookDocument.X(sheetIndex, pageOrder, ref size, out pageCount);
             }
-            catch (LRC.IGExcelPaginationException e)
+            catch (ExcelPagination.IGExcelPaginationException e)
             {
                 ImGearException.ThrowError(ImGearErrorCodes.INTERNAL_FAILURE, e.Message);
             }

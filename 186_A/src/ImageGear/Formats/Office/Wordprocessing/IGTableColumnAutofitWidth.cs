@@ -95,7 +95,7 @@ namespace ImageGear.Formats.Office.Wordprocessing
 						if( tcellPr.TableCellWidth != null && tcellPr.TableCellWidth.Width != null && tcellPr.TableCellWidth.Width.HasValue )
 						{
 							if( tcellPr.TableCellWidth.Type == null || !tcellPr.TableCellWidth.Type.HasValue || ( tcellPr.TableCellWidth.Type.HasValue && tcellPr.TableCellWidth.Type.Value == TableWidthUnitValues.Dxa ) )
-								widths.Add(IGPointUnitsConvert.ParseNumber(tcellPr.TableCellWidth.Width.Value) / 20d * IGPointUnitsConvert.ViewUnitsPerPoint);
+								widths.Add(YSC.I(tcellPr.TableCellWidth.Width.Value) / 20d * YSC.B);
 							else
 								widths.Add(-1); // "pct"
 						}

@@ -181,6 +181,16 @@ namespace Leadtools.Formats.Internal.Nopi
          }
       }
 
+      /// <summary>
+      /// The outline width, kept as an attribute like the stroke colour (the shape builders set it
+      /// with the colour and the dash array).
+      /// </summary>
+      public double StrokeWidth
+      {
+         get { return GetValue<double>("stroke-width"); }
+         set { SetValue<double>("stroke-width", value); }
+      }
+
       public double[] StrokeDashArray
       {
          get
