@@ -1,6 +1,8 @@
 using System;
 using System.IO;
 using System.Reflection;
+using System.Xml.Serialization;
+using ImageGear.ART.NotateXpress.Xml;
 using ImageGear.ART;
 using ImageGear.Core;
 using ImageGear.Formats;
@@ -88,6 +90,21 @@ namespace ImageGear.Annotations.Tests
             Assert.NotNull(((ImGearMetadataTree)image.Metadata.Child).Children.LookUp(32932));
             Assert.NotNull(back);
             Assert.Equal(0, back.MarkCount);
+        }
+
+        // A font node of the other annotation format is read from its XML, and the font converter reads
+        // its face name (trimmed) and its size (a negative height counts as its size). Its style flags are
+        // compared with the hidden string table, which stops them.
+        [Fact]
+        public void TheFontConverterReadsTheNameAndSizeOfAFontNode()
+        {
+            var font = (Font)new XmlSerializer(typeof(Font))
+                .Deserialize(new StringReader("<Font Height=\"-16\" Weight=\"700\"> Arial </Font>"));
+            Type converter = typeof(ImGearARTPage).Assembly.GetType("App.Annotations.FontConverter");
+            object Read(string name) => converter.GetMethod(name, BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, new object[] { font });
+
+            Assert.Equal("Arial", Read("GetFontName"));
+            Assert.Equal(16f, Read("GetFontSize"));
         }
     }
 }

@@ -15,6 +15,14 @@ namespace ArtRendering {
 		public IMarkConverter Converter = null;
 
 		/// <summary>
+		/// The coordinate converter under the name 266's drawing state reads it by.
+		/// </summary>
+		public IMarkConverter DrawTransform
+		{
+			get { return Converter; }
+		}
+
+		/// <summary>
 		/// Gets or sets the page view being rendered to.
 		/// </summary>
 		public ImageGear.Display.IImGearScrollableView View = null;
