@@ -75,8 +75,8 @@ namespace A
                         {
                             // The position is set both as the bounding box and as MC/NC, so the
                             // image is at the shape's top-left corner.
-                            imageFill.MC = imageFill.BoundingBox.F = ShapeTransform.BoundingBox.F;
-                            imageFill.NC = imageFill.BoundingBox.G = ShapeTransform.BoundingBox.G;
+                            imageFill.X = imageFill.BoundingBox.F = ShapeTransform.BoundingBox.F;
+                            imageFill.Y = imageFill.BoundingBox.G = ShapeTransform.BoundingBox.G;
                             Y.CF(imageFill);
                         }
                     }

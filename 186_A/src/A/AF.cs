@@ -222,7 +222,7 @@ namespace A
 				double width = paragraph.BoundingBox.H;
 				int position = 0;
 				TextLineBreak lineBreak = null;
-				this.paragraphSource.C = paragraph;
+				this.paragraphSource.CurrentRun = paragraph;
 				JOC paragraphProperties = new JOC(flowDirection, justification, isFirstLine, false, new BSC(null, this.context), System.Windows.TextWrapping.Wrap, lineSpacing, 0.0, 0.0);
 				while (position < length)
 				{
@@ -546,7 +546,7 @@ namespace A
 					// if it is wider than this.
 					minimumWidth = this.H(null, JZC.B(20721), style).Width;
 				}
-				this.paragraphSource.C = paragraph;
+				this.paragraphSource.CurrentRun = paragraph;
 				JOC paragraphProperties = new JOC(flowDirection, justification, isFirstLine, false, new BSC(null, this.context), System.Windows.TextWrapping.Wrap, lineSpacing, firstLineIndent, 0.0);
 				while (position < length)
 				{
@@ -866,6 +866,14 @@ namespace A
 	{
 		private readonly DocumentFormat.OpenXml.Presentation.Background background;
 
+		// The fill the background was drawn with; a shape that uses the background fill takes it (G).
+		private ElementFill backgroundFill;
+
+		internal ElementFill G
+		{
+			get { return backgroundFill; }
+		}
+
 		private GXC(DocumentFormat.OpenXml.Presentation.Background background, JYC owner, DTC container)
 		: base (owner, container)
 		{
@@ -925,6 +933,7 @@ namespace A
 				fill = AB.L.R(styleIndex);
 				fill.SetFill(background.BackgroundStyleReference);
 			}
+			backgroundFill = fill;
 			if (fill != null)
 			{
 				NPD bounds = new NPD(0.0, 0.0, Y.BoundingBox.H, Y.BoundingBox.I);

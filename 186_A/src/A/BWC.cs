@@ -66,9 +66,9 @@ namespace A
                 BWC otherParagraph = other.Value as BWC;
                 // A new paragraph is built, so neither input is changed by the merge.
                 BWC combined = new BWC();
-                combined.Left = HOC.C(bottomParagraph.Left, otherParagraph.Left);
-                combined.Right = HOC.C(bottomParagraph.Right, otherParagraph.Right);
-                combined.FirstLine = HOC.C(bottomParagraph.FirstLine, otherParagraph.FirstLine);
+                combined.Left = HOC.Resolve(bottomParagraph.Left, otherParagraph.Left);
+                combined.Right = HOC.Resolve(bottomParagraph.Right, otherParagraph.Right);
+                combined.FirstLine = HOC.Resolve(bottomParagraph.FirstLine, otherParagraph.FirstLine);
                 INC result = INC.G(LTC.IB, combined);
                 return result;
             }

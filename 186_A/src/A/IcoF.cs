@@ -184,7 +184,7 @@ namespace A {
 					offset += global::System.Math.Abs(run.Metrics.Properties.Typeface.UnderlinePosition * run.Metrics.Properties.FontRenderingEmSize);
 					thickness = run.Metrics.Properties.Typeface.UnderlineThickness * run.Metrics.Properties.FontRenderingEmSize;
 				}
-			line.BD = thickness;
+			line.StrokeWidth = thickness;
 			line.EF();
 			line.TC(run.BoundingBox.F, offset, true);
 			line.HF(run.BoundingBox.F + run.BoundingBox.H, offset, true);
@@ -200,13 +200,13 @@ namespace A {
 			GVC line;
 			line = GVC.HE(run.BindingElement, null, false);
 			line.StrokeColor = global::System.Windows.Media.Color.FromRgb(0, 0, 0);
-			line.BD = run.Metrics.Properties.Typeface.StrikethroughThickness * run.Metrics.Properties.FontRenderingEmSize;
+			line.StrokeWidth = run.Metrics.Properties.Typeface.StrikethroughThickness * run.Metrics.Properties.FontRenderingEmSize;
 			double offset;
 			offset = run.BoundingBox.G - run.Metrics.ActualBaseline;
 			offset += run.Metrics.Baseline;
 			// Moving up by the thickness and then by the strikethrough position puts the line
 			// above the baseline.
-			offset -= line.BD;
+			offset -= line.StrokeWidth;
 			offset -= run.Metrics.Properties.Typeface.StrikethroughPosition * run.Metrics.Properties.FontRenderingEmSize;
 			line.EF();
 			line.TC(run.BoundingBox.F, offset, true);

@@ -38,10 +38,10 @@ namespace A {
             
             // S overwrites the referenced field only when the attribute is present, so any missing
             // attribute keeps the default set above.
-            bool fontSizeChanged = attributes.S<double>(MMC.FontEmSize, ref EmSizeClass);
-            attributes.S<BaselineAlignment>(OMC.TextBaselineAlignment, ref BaselineAlignClass);
-            bool fontBrushChanged = attributes.S<Brush>(MMC.FontBrush, ref FontBrushField);
-            attributes.S<TextDecorationCollection>(OMC.TextDecorations, ref FontDecorationClass);
+            bool fontSizeChanged = attributes.S<double>(MMC.J, ref EmSizeClass);
+            attributes.S<BaselineAlignment>(OMC.P, ref BaselineAlignClass);
+            bool fontBrushChanged = attributes.S<Brush>(MMC.N, ref FontBrushField);
+            attributes.S<TextDecorationCollection>(OMC.Q, ref FontDecorationClass);
 
             // A Typeface cannot be changed after it is built. The four font parts are therefore
             // collected separately and combined only if at least one was overridden.
@@ -51,16 +51,16 @@ namespace A {
             FontStyle style = FontTypefaceField.Style;
             FontWeight weight = FontTypefaceField.Weight;
 
-            if (attributes.S<FontFamily>(MMC.FontFamily, ref family)) {
+            if (attributes.S<FontFamily>(MMC.I, ref family)) {
                 fontProperyChanged = true;
             }
-            if (attributes.S<FontStretch>(MMC.FontStretch, ref stretch)) {
+            if (attributes.S<FontStretch>(MMC.K, ref stretch)) {
                 fontProperyChanged = true;
             }
-            if (attributes.S<FontStyle>(MMC.FontStyle, ref style)) {
+            if (attributes.S<FontStyle>(MMC.L, ref style)) {
                 fontProperyChanged = true;
             }
-            if (attributes.S<FontWeight>(MMC.FontWeight, ref weight)) {
+            if (attributes.S<FontWeight>(MMC.M, ref weight)) {
                 fontProperyChanged = true;
             }
 

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Globalization;
 using ImageGear.Formats.Office.Spreadsheets;
+using IGBorderEdgeType = ImageGear.Formats.Office.Spreadsheets.IGBorderEdgeType;
 
 namespace A
 {

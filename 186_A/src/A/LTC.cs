@@ -435,7 +435,7 @@ namespace A
                     item = Inlines[i - 1];
                     GOC textInline = item as GOC;
                     // Only text runs (GOC) can be split. A run of another type here would be null.
-                    GOC tail = textInline.YD(item.ED - (num - position));
+                    GOC tail = textInline.Split(item.ED - (num - position));
                     item.BindingElement.ParentNode.InsertAfter(tail.BindingElement, item.BindingElement);
                     Inlines.Insert(i, tail);
                     tail.Position = position;
@@ -448,7 +448,7 @@ namespace A
             {
                 OMC last = Inlines[Inlines.Count - 1];
                 GOC lastText = last as GOC;
-                GOC lastTail = lastText.YD(last.ED - (num - position));
+                GOC lastTail = lastText.Split(last.ED - (num - position));
                 last.BindingElement.ParentNode.InsertAfter(lastTail.BindingElement, last.BindingElement);
                 Inlines.Insert(Inlines.Count, lastTail);
                 lastTail.Position = position;

@@ -28,7 +28,7 @@ namespace A
                 case DocumentFormat.OpenXml.Drawing.ShapeTypeValues.RoundRectangle:
                     return new BZC(parent, transform, adjustValues, settings);
                 case DocumentFormat.OpenXml.Drawing.ShapeTypeValues.Snip1Rectangle:
-                    return new QRC(parent, transform, adjustValues, settings);
+                    return new SnipSingleCornerRectangleShape(parent, transform, adjustValues, settings);
                 case DocumentFormat.OpenXml.Drawing.ShapeTypeValues.Snip2SameRectangle:
                     return new PRC(parent, transform, adjustValues, settings);
                 case DocumentFormat.OpenXml.Drawing.ShapeTypeValues.Snip2DiagonalRectangle:

@@ -180,6 +180,39 @@ namespace A
       }
     }
 
+    // The layout classes call the members above and below by their short names (context.Q.Width,
+    // context.X(styleId), context.AB(style), context.BB(), ONC.S(page)...); each short name is the
+    // member of the same form here.
+    public Size Q
+    {
+      get { return PageSize; }
+    }
+
+    public static Brush S(JWD page)
+    {
+      return GetSolidColorBrush(page);
+    }
+
+    public NVC X(string styleId)
+    {
+      return GetStyle(styleId);
+    }
+
+    public EXC Y(int numId, int ilvl)
+    {
+      return GetList(numId, ilvl);
+    }
+
+    public FlowDirection AB(NVC paragraphStyle)
+    {
+      return GetDefaultAlignment(paragraphStyle);
+    }
+
+    public JWD BB()
+    {
+      return AppendPage();
+    }
+
     public static bool IsRecognizedMswDocument(Stream stream)
     {
       return new DSC(stream).Recognize();
@@ -279,7 +312,7 @@ namespace A
       // ResetGlobals empties m_pages. The first page must be added after it, because Paginate
       // always takes the last entry in the list.
       ResetGlobals();
-      Formatter.BeginJob();
+      Formatter.F();
       m_pages.Add(CreatePageNode(givenPageSize, true));
 
       JWD[] paginated = Paginate();
@@ -336,7 +369,7 @@ namespace A
       NVC style = m_styles[styleId] as NVC;
       if (style == null)
         return null;
-      return style.Clone();
+      return style.S();
     }
 
     public EXC GetList(int numId, int ilvl)
@@ -368,7 +401,7 @@ namespace A
       FlowDirection direction = Defaults.FlowDirection;
       if (paragraphStyle != null)
       {
-        paragraphStyle.TryGetValue<FlowDirection>(NNC.XB, ref direction);
+        paragraphStyle.Y<FlowDirection>(NNC.XB, ref direction);
       }
       return direction;
     }
@@ -398,7 +431,7 @@ namespace A
             Wordprocessing.RunPropertiesDefault runDefault = docDefaults.RunPropertiesDefault;
             if (runDefault != null && runDefault.RunPropertiesBaseStyle != null)
             {
-              ZRC.ms_defaultRunStyle = ZRC.ReadStyle(runDefault.RunPropertiesBaseStyle, this);
+              ZRC.TF = ZRC.WE(runDefault.RunPropertiesBaseStyle, this);
             }
           }
           else
@@ -419,10 +452,10 @@ namespace A
                     NNC.NE = openxmlstyle.StyleId.Value;
                     break;
                   case Wordprocessing.StyleValues.Numbering:
-                    EYC.ms_defaultStyleId = openxmlstyle.StyleId.Value;
+                    EYC.G = openxmlstyle.StyleId.Value;
                     break;
                   case Wordprocessing.StyleValues.Character:
-                    ZRC.ms_defaultStyleId = openxmlstyle.StyleId.Value;
+                    ZRC.NE = openxmlstyle.StyleId.Value;
                     break;
                 }
               }
@@ -436,19 +469,19 @@ namespace A
               }
               if (openxmlstyle.TableStyleConditionalFormattingTableRowProperties != null)
               {
-                style = NVC.MergeProperties(style, LNC.ReadProperties(openxmlstyle.TableStyleConditionalFormattingTableRowProperties), this);
+                style = NVC.R(style, LNC.ReadProperties(openxmlstyle.TableStyleConditionalFormattingTableRowProperties), this);
               }
               if (openxmlstyle.StyleTableCellProperties != null)
               {
-                style = NVC.MergeProperties(style, CYC.ReadProperties(openxmlstyle.StyleTableCellProperties, this), this);
+                style = NVC.R(style, CYC.ReadProperties(openxmlstyle.StyleTableCellProperties, this), this);
               }
               if (openxmlstyle.StyleParagraphProperties != null)
               {
-                style = NVC.MergeProperties(style, NNC.WE(openxmlstyle.StyleParagraphProperties, this), this);
+                style = NVC.R(style, NNC.WE(openxmlstyle.StyleParagraphProperties, this), this);
               }
               if (openxmlstyle.StyleRunProperties != null)
               {
-                style = NVC.MergeProperties(style, ZRC.ReadStyle(openxmlstyle.StyleRunProperties, this), this);
+                style = NVC.R(style, ZRC.WE(openxmlstyle.StyleRunProperties, this), this);
               }
               if (style == null)
               {
@@ -686,7 +719,7 @@ namespace A
           // A caller-supplied size is checked against the smallest size the content needs. The
           // formatter measures the content and the page margins are added on each axis. The method
           // throws if either side of the requested size is smaller than that total.
-          OVC minSize = Formatter.ExecutePagination(null, JZC.B(3296), null);
+          OVC minSize = Formatter.H(null, JZC.B(3296), null);
           if (pageMargin != null)
           {
             minSize.Width += pageMargin.Left + pageMargin.Right;
@@ -793,10 +826,10 @@ namespace A
 
     private void InitGlobals()
     {
-      ZRC.ResetDefaults();
+      ZRC.TE();
       NNC.TE();
       UMC.TE();
-      Numberer.ResetGlobals();
+      Numberer.H();
       ShapeTypeStorage.ResetGlobals();
     }
 
@@ -806,7 +839,7 @@ namespace A
       UMC.UE();
 
       m_pages.Clear();
-      Numberer.ClearLists(true);
+      Numberer.I(true);
     }
 
     /// <summary>

@@ -16,11 +16,11 @@ namespace A
         {
             get
             {
-                return HD<double>(JZC.B(1772));
+                return GetValue<double>(JZC.B(1772));
             }
             set
             {
-                ID<double>(JZC.B(1772), System.Math.Round(value, 2));
+                SetValue<double>(JZC.B(1772), System.Math.Round(value, 2));
             }
         }
 
@@ -28,11 +28,11 @@ namespace A
         {
             get
             {
-                return HD<double>(JZC.B(1700));
+                return GetValue<double>(JZC.B(1700));
             }
             set
             {
-                ID<double>(JZC.B(1700), System.Math.Round(value, 2));
+                SetValue<double>(JZC.B(1700), System.Math.Round(value, 2));
             }
         }
 
@@ -40,11 +40,11 @@ namespace A
         {
             get
             {
-                return HD<double>(JZC.B(1900));
+                return GetValue<double>(JZC.B(1900));
             }
             set
             {
-                ID<double>(JZC.B(1900), System.Math.Round(value, 2));
+                SetValue<double>(JZC.B(1900), System.Math.Round(value, 2));
             }
         }
 
@@ -52,11 +52,11 @@ namespace A
         {
             get
             {
-                return HD<double>(JZC.B(1994));
+                return GetValue<double>(JZC.B(1994));
             }
             set
             {
-                ID<double>(JZC.B(1994), System.Math.Round(value, 2));
+                SetValue<double>(JZC.B(1994), System.Math.Round(value, 2));
             }
         }
 
@@ -68,7 +68,7 @@ namespace A
         {
             RYC gradient = new RYC(document.CreateElement(string.Empty, JZC.B(21138), JZC.B(1060)) as VCD);
             // The shared counter AC grows with each gradient, so every gradient id is distinct.
-            gradient.AD = string.Format(JZC.B(17469), JZC.B(17482), AC++);
+            gradient.Id = string.Format(JZC.B(17469), JZC.B(17482), AC++);
             gradient.PF = brush.StartPoint.X;
             gradient.QF = brush.StartPoint.Y;
             gradient.RF = brush.EndPoint.X;
@@ -109,7 +109,7 @@ namespace A
         public override NopiElement Clone(JWD document)
         {
             RYC copy = new RYC(document.CreateElement(string.Empty, JZC.B(4398), JZC.B(1060)) as VCD);
-            copy.JD(this);
+            copy.CopyFrom(this);
             return copy;
         }
     }

@@ -193,8 +193,8 @@ namespace A
 				{
 					picture.BoundingBox.F = ShapeTransform.BoundingBox.F;
 					picture.BoundingBox.G = ShapeTransform.BoundingBox.G;
-					picture.MC = ShapeTransform.BoundingBox.F;
-					picture.NC = ShapeTransform.BoundingBox.G;
+					picture.X = ShapeTransform.BoundingBox.F;
+					picture.Y = ShapeTransform.BoundingBox.G;
 					Y.CF( picture );
 				}
 			}

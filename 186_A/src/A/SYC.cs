@@ -11,11 +11,11 @@ namespace A
         {
             get
             {
-                return this.HD<double>(JZC.B(14262));
+                return this.GetValue<double>(JZC.B(14262));
             }
             set
             {
-                this.ID<double>(JZC.B(14262), value);
+                this.SetValue<double>(JZC.B(14262), value);
             }
         }
 
@@ -23,11 +23,11 @@ namespace A
         {
             get
             {
-                return this.HD<double>(JZC.B(14267));
+                return this.GetValue<double>(JZC.B(14267));
             }
             set
             {
-                this.ID<double>(JZC.B(14267), value);
+                this.SetValue<double>(JZC.B(14267), value);
             }
         }
 
@@ -35,11 +35,11 @@ namespace A
         {
             get
             {
-                return this.HD<double>(JZC.B(14272));
+                return this.GetValue<double>(JZC.B(14272));
             }
             set
             {
-                this.ID<double>(JZC.B(14272), value);
+                this.SetValue<double>(JZC.B(14272), value);
             }
         }
 
@@ -47,11 +47,11 @@ namespace A
         {
             get
             {
-                return this.HD<double>(JZC.B(14277));
+                return this.GetValue<double>(JZC.B(14277));
             }
             set
             {
-                this.ID<double>(JZC.B(14277), value);
+                this.SetValue<double>(JZC.B(14277), value);
             }
         }
 
@@ -63,8 +63,8 @@ namespace A
         public static SYC HE(JWD document, VCD before, double centerX, double centerY, double radiusX, double radiusY)
         {
             SYC ellipse = new SYC(document.CreateElement(string.Empty, JZC.B(678), JZC.B(1060)) as VCD);
-            ellipse.MC = centerX;
-            ellipse.NC = centerY;
+            ellipse.X = centerX;
+            ellipse.Y = centerY;
             ellipse.TF = radiusX;
             ellipse.UF = radiusY;
             ellipse.BoundingBox.F = centerX - radiusX;
@@ -85,7 +85,7 @@ namespace A
         public override NopiElement Clone(JWD document)
         {
             SYC copy = new SYC(document.CreateElement(string.Empty, JZC.B(678), JZC.B(1060)) as VCD);
-            copy.JD(this);
+            copy.CopyFrom(this);
             return copy;
         }
 
@@ -96,8 +96,8 @@ namespace A
         public override void Offset(double dx, double dy)
         {
             base.Offset(dx, dy);
-            MC += dx;
-            NC += dy;
+            X += dx;
+            Y += dy;
         }
 
         /// <summary>
@@ -106,8 +106,8 @@ namespace A
         /// </summary>
         public override void Arrange(double x, double y, double width, double height, double extra, System.Windows.FlowDirection flowDirection, UVC layout)
         {
-            MC = x + TF;
-            NC = y + UF;
+            X = x + TF;
+            Y = y + UF;
             BoundingBox.F = x;
             BoundingBox.G = y;
         }

@@ -117,7 +117,7 @@ namespace A
             // Contextual spacing is sticky: once either style turns it on, the merged style has it
             // on.
             outStyle.IsContextualSpacing = styleA.IsContextualSpacing ? styleA.IsContextualSpacing : styleB.IsContextualSpacing;
-            outStyle.NumberingStyle = UWC.H(styleA.NumberingStyle, styleB.NumberingStyle);
+            outStyle.NumberingStyle = UWC.GetFinalList(styleA.NumberingStyle, styleB.NumberingStyle);
             outStyle.ParagraphTabs = YNC.OD(styleA.ParagraphTabs, styleB.ParagraphTabs);
             bool found;
             foreach (TVC setter in styleA.Setters)

@@ -31,7 +31,7 @@ namespace A
 		{
 			( (XmlNode)BindingElement ).InnerText = parent.Text;
 
-			this.ID<string>(JZC.B(4482), JZC.B(4501));
+			this.SetValue<string>(JZC.B(4482), JZC.B(4501));
 
 			this.m_Parent = parent;
 
@@ -76,7 +76,7 @@ namespace A
 		/// <returns></returns>
 		public override string ToString()
 		{
-			return string.Format( CultureInfo.InvariantCulture, "{0},{1} {2}x{3} {4}", MC, NC, BoundingBox.H, BoundingBox.I, ((XmlNode)BindingElement).InnerText );
+			return string.Format( CultureInfo.InvariantCulture, "{0},{1} {2}x{3} {4}", X, Y, BoundingBox.H, BoundingBox.I, ((XmlNode)BindingElement).InnerText );
 		}
 	}
 }

@@ -32,6 +32,8 @@ namespace A
             // StartX and StartY).
             this.StartX = shape.BoundingBox.F;
             this.StartY = shape.BoundingBox.G;
+            // And its right and bottom (the readable build's EndX and EndY).
+            this.EndY = this.StartY + this.Height;
             this.Formula = new TRC(this.Width, this.Height);
 
             double mirror = 1;
@@ -58,6 +60,8 @@ namespace A
         protected double StartX { get; private set; }
 
         protected double StartY { get; private set; }
+
+        protected double EndY { get; private set; }
 
         protected TRC Formula { get; private set; }
 

@@ -2,8 +2,8 @@
 // (JYC.L): made for the presentation context, filled from the slide master (N) and overridden by a layout's
 // or slide's colour mapping (O); a shape's colours and fills are resolved through it. How the theme and
 // mapping are read is in no file, so N, O, S, T (the theme entry of a scheme colour, which XWC reads
-// through its IB) and the theme's line style (Q) and fill (R) at an index stop with an
-// error.
+// through its IB), the theme's line style (Q) and fill (R) at an index and the text styles of a kind of
+// placeholder (P) stop with an error.
 namespace A
 {
     using DocumentFormat.OpenXml.Packaging;
@@ -28,6 +28,12 @@ namespace A
         public void O(DocumentFormat.OpenXml.Drawing.OverrideColorMapping mapping)
         {
             ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+        }
+
+        public NRC P(BTC textStyleKind)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+            return null;
         }
 
         public DocumentFormat.OpenXml.Drawing.Color2Type T(DocumentFormat.OpenXml.Drawing.SchemeColorValues schemeColor)

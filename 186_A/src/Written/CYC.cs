@@ -3,7 +3,8 @@
 // NPC), owning row (Parent), and the style properties a cell's borders (R) and margins (FD) are kept under.
 // Those two are registered under names from the part's hidden string table, which stays unread, and how a
 // w:tcPr becomes a cell style (ReadProperties, WE), how a cell is stretched (SH), closed (TH) or split (RH)
-// are in no file, so those members stop with an error naming what is missing.
+// are in no file, so those members stop with an error naming what is missing. WH sets a cell's bottom and
+// its merge state.
 namespace A
 {
     using System.Windows;
@@ -58,6 +59,16 @@ namespace A
         public static void RH(CYC target, int targetColumn, CYC source, int sourceColumn)
         {
             ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+        }
+
+        /// <summary>
+        /// Sets the cell's bottom edge and its vertical merge state: UMC ends a merge start this way,
+        /// passing the cell's own bottom and IGTableCellVerticalMergeType.None.
+        /// </summary>
+        public void WH(double bottom, IGTableCellVerticalMergeType verticalMerge)
+        {
+            BoundingBox.I = bottom - BoundingBox.G;
+            MH = verticalMerge;
         }
 
         public void SH(double left, double top, double right, double bottom)

@@ -4,8 +4,8 @@
 // cell reference (Reference), its Open XML cell (OpenXmlCell) and its row (Parent); the text spill of a row
 // (COC.H) reads whether a cell's content may spill (KE) and whether a cell stops a spill (JE), marks the
 // shared edges of its border set (Border, an EOC) and points a covered cell at the cell that spills into
-// it (MasterCell). The cell's borders, fill and other look are kept in its style under FB, IB, JB
-// and KB. Those are registered under names from the part's hidden string table, which stays unread, and how
+// it (MasterCell). The cell's borders, fill and other look are kept in its style under FB, IB and JB;
+// the text layout (NTC) keeps a padding of KB inside each side of a cell. The style slots are registered under names from the part's hidden string table, which stays unread, and how
 // a cell is read and drawn is in no file, so those members stop with an error naming what is missing.
 namespace A
 {
@@ -13,7 +13,7 @@ namespace A
     using DocumentFormat.OpenXml.Spreadsheet;
     using ImageGear.Core;
 
-    internal class ITC : LMC
+    internal class ITC : MMC
     {
         private const string NoRules = "The worksheet cell (ITC) is not in the files: how a cell is read and drawn is missing.";
 
@@ -23,7 +23,15 @@ namespace A
 
         public static readonly DependencyProperty JB = Unregistered();
 
-        public static readonly DependencyProperty KB = Unregistered();
+        /// <summary>The padding inside each side of a cell; its value is in no file.</summary>
+        public static double KB
+        {
+            get
+            {
+                ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The worksheet cell's padding (ITC.KB) is in no file.");
+                return 0;
+            }
+        }
 
         public ITC(VCD element) : base(element)
         {
@@ -47,7 +55,7 @@ namespace A
 
         private static DependencyProperty Unregistered()
         {
-            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The worksheet cell's style properties (ITC.FB, IB, JB, KB) are registered under names from the hidden string table, which is not decoded.");
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The worksheet cell's style properties (ITC.FB, IB, JB) are registered under names from the hidden string table, which is not decoded.");
             return null;
         }
 
@@ -61,6 +69,12 @@ namespace A
         {
             ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
             return null;
+        }
+
+        /// <summary>Measures the cell against the next cell of its row and the row below it, on its page.</summary>
+        public void XC(ITC nextCell, COC nextRow, VCD page)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
         }
 
         public override LMC WC(JWD document)

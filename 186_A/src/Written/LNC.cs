@@ -2,7 +2,9 @@
 // layout engine's element model (UMC.Rows): its cells in column order, its flags (IRC), its bottom (PF) and
 // height. How a w:tr becomes a laid-out row (VE), how a row's conditional-format properties become a style
 // (ReadProperties, WE), and how a row finds the cell over a grid column (QF) or is joined after a clone (RF)
-// are in no file, so those members stop with an error naming what is missing.
+// are in no file, so those members stop with an error naming what is missing; so do the readers of a row's
+// w:trPr and w:tblPrEx into a style (the two WE overloads UMC calls). The row's height (Height) is a value a
+// merged cell can grow (UMC), kept as the readable row model keeps its row height (a value in layout units).
 namespace A
 {
     using System.Collections.Generic;
@@ -25,6 +27,8 @@ namespace A
         }
 
         public IRC Flags { get; set; }
+
+        public RowHeight Height { get; set; } = new RowHeight();
 
         public double PF
         {
@@ -49,6 +53,19 @@ namespace A
             return null;
         }
 
+        public static NVC WE(TableRowProperties properties, NVC style, OOC look, ONC context)
+        {
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+            return null;
+        }
+
+        public static NVC WE(TablePropertyExceptions exceptions, out ushort flags, ONC context)
+        {
+            flags = 0;
+            ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
+            return null;
+        }
+
         public CYC QF(int column)
         {
             ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
@@ -64,6 +81,11 @@ namespace A
         {
             ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRules);
             return null;
+        }
+
+        internal class RowHeight
+        {
+            public double Value { get; set; }
         }
     }
 }

@@ -28,7 +28,7 @@ namespace A
             get
             {
                 ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, NoRenderer);
-                return null;
+                return default(WO);
             }
         }
 

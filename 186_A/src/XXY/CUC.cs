@@ -46,7 +46,7 @@ namespace XXY
         {
             get
             {
-                return this.HD<string>(JZC.B(17269));
+                return this.GetValue<string>(JZC.B(17269));
             }
 
             set
@@ -61,7 +61,7 @@ namespace XXY
                 }
 
                 transform += value;
-                this.ID<string>(JZC.B(17269), transform);
+                this.SetValue<string>(JZC.B(17269), transform);
             }
         }
 
@@ -70,8 +70,8 @@ namespace XXY
         /// </summary>
         public string UE
         {
-            get { return this.HD<string>(JZC.B(17304)); }
-            set { this.ID<string>(JZC.B(17304), value); }
+            get { return this.GetValue<string>(JZC.B(17304)); }
+            set { this.SetValue<string>(JZC.B(17304), value); }
         }
 
         /// <summary>
@@ -112,10 +112,10 @@ namespace XXY
         {
             base.Offset(x, y);
 
-            // MC and NC are reread from the box after the base call, so they reflect the new
+            // X and Y are reread from the box after the base call, so they reflect the new
             // position.
-            this.MC = this.BoundingBox.F;
-            this.NC = this.BoundingBox.G;
+            this.X = this.BoundingBox.F;
+            this.Y = this.BoundingBox.G;
         }
 
         /// <summary>

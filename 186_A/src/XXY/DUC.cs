@@ -28,10 +28,10 @@ namespace XXY
         /// </summary>
         public double WE
         {
-            get { return this.HD<double>(JZC.B(14262)); }
+            get { return this.GetValue<double>(JZC.B(14262)); }
             // Only cx is rounded, to two decimals, e.g. 0.456 is stored as 0.46. The cy, r, fx and
             // fy values keep full precision.
-            set { this.ID<double>(JZC.B(14262), Math.Round(value, 2)); }
+            set { this.SetValue<double>(JZC.B(14262), Math.Round(value, 2)); }
         }
 
         /// <summary>
@@ -39,8 +39,8 @@ namespace XXY
         /// </summary>
         public double XE
         {
-            get { return this.HD<double>(JZC.B(14267)); }
-            set { this.ID<double>(JZC.B(14267), value); }
+            get { return this.GetValue<double>(JZC.B(14267)); }
+            set { this.SetValue<double>(JZC.B(14267), value); }
         }
 
         /// <summary>
@@ -48,8 +48,8 @@ namespace XXY
         /// </summary>
         public double YE
         {
-            get { return this.HD<double>(JZC.B(1518)); }
-            set { this.ID<double>(JZC.B(1518), value); }
+            get { return this.GetValue<double>(JZC.B(1518)); }
+            set { this.SetValue<double>(JZC.B(1518), value); }
         }
 
         /// <summary>
@@ -57,8 +57,8 @@ namespace XXY
         /// </summary>
         public double ZE
         {
-            get { return this.HD<double>(JZC.B(17430)); }
-            set { this.ID<double>(JZC.B(17430), value); }
+            get { return this.GetValue<double>(JZC.B(17430)); }
+            set { this.SetValue<double>(JZC.B(17430), value); }
         }
 
         /// <summary>
@@ -66,8 +66,8 @@ namespace XXY
         /// </summary>
         public double AF
         {
-            get { return this.HD<double>(JZC.B(17435)); }
-            set { this.ID<double>(JZC.B(17435), value); }
+            get { return this.GetValue<double>(JZC.B(17435)); }
+            set { this.SetValue<double>(JZC.B(17435), value); }
         }
 
         /// <summary>
@@ -84,7 +84,7 @@ namespace XXY
 
             // The id number comes from the counter shared by all gradients and is
             // post-incremented. Each call gets a new number until UD resets it.
-            radialGradient.AD = string.Format(JZC.B(17469), JZC.B(17482), AC++);
+            radialGradient.Id = string.Format(JZC.B(17469), JZC.B(17482), AC++);
 
             radialGradient.WE = brush.Center.X;
             radialGradient.XE = brush.Center.Y;
@@ -161,7 +161,7 @@ namespace XXY
             // document.
             DUC linked = new DUC((ownerDocument.CreateElement(string.Empty, JZC.B(4398), JZC.B(1060)) as VCD));
 
-            linked.JD(this);
+            linked.CopyFrom(this);
 
             return linked;
         }

@@ -88,7 +88,7 @@ namespace XXY
                 }
                 else if (oval != null)
                 {
-                    LPC o = new LPC(oval, this.ParentParagraph, this.Style, this.Document, this);
+                    OvalShape o = new OvalShape(oval, this.ParentParagraph, this.Style, this.Document, this);
                     o.Y();
                     this.Shape.CF(o.Shape);
                 }

@@ -1179,7 +1179,7 @@ namespace Drarivan.ImagXpressSdk
                             if (regulator.Right != null)
                                 correction -= regulator.Right.Value;
                         if (regulator.FirstLine == null)
-                            regulator.FirstLine = new VYC(0, true);
+                            regulator.FirstLine = new SRC(0, true);
                         regulator.FirstLine.Value += correction;
                         AG(false);
                         StylesReference.Formatter.G(this);

@@ -66,7 +66,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 name = groupShapeElement.NonVisualGroupShapeProperties.NonVisualDrawingProperties.Name;
                 if (!string.IsNullOrEmpty(name))
                 {
-                    Y.Name = name;
+                    Y.Id = name;
                 }
             }
 
@@ -82,21 +82,21 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                 {
                     // While a layout is loading, placeholder elements are skipped; otherwise every
                     // element is added.
-                    if (!AB.IsLayoutLoading || !WQC.NativeLayout((DocumentFormat.OpenXml.Presentation.Shape)element))
+                    if (!AB.IsLayoutLoading || !WQC.QB((DocumentFormat.OpenXml.Presentation.Shape)element))
                     {
-                        HQC pptn = WQC.NativeShapeFrame((DocumentFormat.OpenXml.Presentation.Shape)element,
+                        HQC pptn = WQC.JB((DocumentFormat.OpenXml.Presentation.Shape)element,
                                                                        AB, transformInfo);
 
                         // When the child has a layout frame, that frame is added before the shape
                         // frame so it sits beneath it.
                         if (pptn.Z != null)                        
                         {
-                            Y.AddParentFrame(pptn.Z);
-                            Y.AddParentFrame(pptn.Y);
+                            Y.CF(pptn.Z);
+                            Y.CF(pptn.Y);
                         }
                         else
                         {
-                            Y.AddParentFrame(pptn.Y);
+                            Y.CF(pptn.Y);
                         }
                     }
                 }
@@ -114,44 +114,44 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                                                      transformInfo
                                                     );
 
-                        Y.AddParentFrame(pptnf);
+                        Y.CF(pptnf);
                     }
                 }
 
                 else if (element is DocumentFormat.OpenXml.Presentation.Picture)
                 {
                     if (!AB.IsLayoutLoading ||
-                        !IQC.NativeLayout((DocumentFormat.OpenXml.Presentation.Picture)element))
+                        !IQC.QB((DocumentFormat.OpenXml.Presentation.Picture)element))
                     {
-                        YUC pptno = IQC.NativeImageFrame((DocumentFormat.OpenXml.Presentation.Picture)element,
+                        YUC pptno = IQC.JB((DocumentFormat.OpenXml.Presentation.Picture)element,
                                                           AB, transformInfo);
-                        Y.AddParentFrame(pptno);
+                        Y.CF(pptno);
                     }
                 }
 
                 else if (element is DocumentFormat.OpenXml.Presentation.ConnectionShape)
                 {
                     if (!AB.IsLayoutLoading ||
-                        !CZC.NativeLayout((DocumentFormat.OpenXml.Presentation.ConnectionShape)element))
+                        !CZC.QB((DocumentFormat.OpenXml.Presentation.ConnectionShape)element))
                     {
 
-                        YUC pptnfc = CZC.NativeShapeFrame((DocumentFormat.OpenXml.Presentation.ConnectionShape)element,
+                        YUC pptnfc = CZC.JB((DocumentFormat.OpenXml.Presentation.ConnectionShape)element,
                                                            AB, transformInfo);
 
-                        Y.AddParentFrame(pptnfc);
+                        Y.CF(pptnfc);
                     }
                 }
 
                 else if (element is DocumentFormat.OpenXml.Presentation.GraphicFrame)
                 {
                     if (!AB.IsLayoutLoading || 
-                        !SUC.NativeLayout((DocumentFormat.OpenXml.Presentation.GraphicFrame)element))
+                        !SUC.QB((DocumentFormat.OpenXml.Presentation.GraphicFrame)element))
                     {
                         YUC pptogf =
-                            SUC.NativeTableFrame(
+                            SUC.JB(
                                                   element as DocumentFormat.OpenXml.Presentation.GraphicFrame, AB,
                                                   transformInfo);
-                        Y.AddParentFrame(pptogf);
+                        Y.CF(pptogf);
                     }
                 }
             }

@@ -184,7 +184,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
                             AOC ind = paraIndent.Value as AOC;
                             if (ind.FirstLine == null)
                             {
-                                paraIndent = paraProps.Y(JQC.IndentationSpecialS);
+                                paraIndent = paraProps.Y(JQC.B);
                                 // When the paragraph sets no first line but has a nonzero special
                                 // offset, the list first line is cleared so the paragraph value
                                 // applies.

@@ -342,14 +342,14 @@ namespace Drarivan.PresentationKnowledge
                                 // In justified text a run may have each character positioned
                                 // separately, using per-character distances that include the
                                 // justification spacing.
-                                if (textCharactersExtended.Run.ZD())
+                                if (textCharactersExtended.Run.SplitLetters())
                                 {
                                     // When the run holds more characters than fit on this line,
                                     // the extra characters are split off with AE so that they flow
                                     // to the next line.
                                     if (textCharactersExtended.Run.Content.Count > textSpan.Length)
                                     {
-                                        textCharactersExtended.Run.AE(textSpan.Length, textCharactersExtended.Run.Content.Count - textSpan.Length);
+                                        textCharactersExtended.Run.RemoveContent(textSpan.Length, textCharactersExtended.Run.Content.Count - textSpan.Length);
                                     }
 
                                     textCharactersExtended.Run.BoundingBox.F = (leftToRight) ? textStart + distance : textStart - distance - headBounds.Width;
@@ -481,6 +481,18 @@ namespace Drarivan.PresentationKnowledge
                     textLine.Dispose();
                 }
             }
+        }
+
+        // The sheet layout calls the two members below by the short names the Word formatter FXC gives
+        // its own: H for a paragraph's measured sizes, I for the metrics of a run's first line.
+        public void H(LTC element, KRC constrained)
+        {
+            MinMaxText(element, constrained);
+        }
+
+        public JPC I(GOC textRun, string text, AXC elementStyle)
+        {
+            return FirstLineMetricsOfText(textRun, text, elementStyle);
         }
 
         /// <summary>
@@ -616,7 +628,7 @@ namespace Drarivan.PresentationKnowledge
             bool copiedFormatting = true;
             if (textRun == null)
             {
-                textRun = GOC.TD((LTC)null, text, elementStyle);
+                textRun = GOC.Create((LTC)null, text, elementStyle);
                 copiedFormatting = false;
             }
 

@@ -479,12 +479,12 @@ namespace IGCore.IO
 
 		public Brush X(Color color, ZWC resource)
 		{
-			return KPC.A(color, this, resource);
+			return SpreadsheetColors.AddColorSetter(color, this, resource);
 		}
 
 		public void Y(Fill fill, ZWC resource)
 		{
-			KPC.B<ITC>(fill, this, resource);
+			SpreadsheetColors.AddFillSetter<ITC>(fill, this, resource);
 		}
 
 		public void Z(Font font, ZWC resource)

@@ -36,7 +36,7 @@ namespace Drarivan.ImageGearOfficeSdk.OOXML
                 }
                 else if (element is Oval)
                 {
-                    LPC.Y(element as Oval, paragraph, documentLayout, document);
+                    OvalShape.Render(element as Oval, paragraph, documentLayout, document);
                 }
                 else if (element is DocumentFormat.OpenXml.Vml.Shape)
                 {

@@ -81,9 +81,9 @@ namespace ImageGear.Formats.Office
             }
             // Detaches the existing pages before they are replaced, so they stop referring to this
             // document.
-            if (m_Pages != null)
+            if (PageArray != null)
             {
-                foreach (ImGearPage igearPage in m_Pages)
+                foreach (ImGearExcelBookPage igearPage in PageArray)
                 {
                     if (igearPage != null)
                     {
@@ -92,7 +92,7 @@ namespace ImageGear.Formats.Office
                 }
             }
             ImGearDocumentPageArray igearDocumentPageArray = new ImGearDocumentPageArray();
-            igearDocumentPageArray.B = this;
+            igearDocumentPageArray.Owner = this;
             ImGearDocumentPageArray igearDocumentPageArray2 = igearDocumentPageArray;
             if (array.Length > 0)
             {
@@ -106,7 +106,7 @@ namespace ImageGear.Formats.Office
                     index++;
                 }
             }
-            m_Pages = ImGearDocumentPageArray.M(igearDocumentPageArray2);
+            PageArray = igearDocumentPageArray2;
         }
     }
 }

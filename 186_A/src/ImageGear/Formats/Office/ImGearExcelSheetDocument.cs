@@ -96,7 +96,7 @@ namespace ImageGear.Formats.Office
         private void PreloadPages(RPC[] pages)
         {
             ImGearDocumentPageArray array = new ImGearDocumentPageArray();
-            array.B = this;
+            array.Owner = this;
 
             if (pages.Length != 0)
             {
@@ -106,7 +106,7 @@ namespace ImageGear.Formats.Office
                     array.Add(page);
                 }
             }
-            this.m_Pages = ImGearDocumentPageArray.M(array);
+            this.PageArray = array;
         }
 
         #endregion

@@ -67,9 +67,9 @@ namespace ImageGear.Formats.Office
 				return;
 
 			// Old pages are detached before the new array replaces them.
-			if( m_Pages != null )
+			if( PageArray != null )
 			{
-				foreach( Core.ImGearPage oldPage in m_Pages )
+				foreach( ImGearPowerPointPage oldPage in PageArray )
 				{
 					if( oldPage != null )
 						oldPage.FB();
@@ -77,7 +77,7 @@ namespace ImageGear.Formats.Office
 			}
 
 			Core.ImGearDocumentPageArray pageArray = new Core.ImGearDocumentPageArray();
-			pageArray.B = this;
+			pageArray.Owner = this;
 			if( sources.Length != 0 )
 			{
 				// A negative start clamps to 0, and a start past the end clamps to the last slide.
@@ -91,7 +91,7 @@ namespace ImageGear.Formats.Office
 					pageArray.Add( page );
 				}
 			}
-			m_Pages = Core.ImGearDocumentPageArray.M( pageArray );
+			PageArray = pageArray;
 		}
 	}
 }

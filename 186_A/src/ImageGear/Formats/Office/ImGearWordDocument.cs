@@ -89,11 +89,11 @@ namespace ImageGear.Formats.Office
                 return;
             }
 
-            if (m_Pages != null)
+            if (PageArray != null)
             {
                 // Old pages are torn down only after pagination succeeds, so a failed call keeps
                 // them.
-                foreach (global::ImageGear.Core.ImGearPage imGearPage in m_Pages)
+                foreach (ImGearWordPage imGearPage in PageArray)
                 {
                     if (imGearPage == null)
                     {
@@ -105,7 +105,7 @@ namespace ImageGear.Formats.Office
             }
 
             global::ImageGear.Core.ImGearDocumentPageArray array = new global::ImageGear.Core.ImGearDocumentPageArray();
-            array.B = this;
+            array.Owner = this;
             global::ImageGear.Core.ImGearDocumentPageArray array2 = array;
 
             if (pages.Length > 0)
@@ -127,7 +127,7 @@ namespace ImageGear.Formats.Office
 
             }
 
-            m_Pages = global::ImageGear.Core.ImGearDocumentPageArray.M(array2);
+            PageArray = array2;
         }
         #endregion
     }

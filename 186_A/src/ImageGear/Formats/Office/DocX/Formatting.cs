@@ -55,7 +55,7 @@ namespace ImageGear.Formats.Office.DocX
             bool typefaceComponentsSet = false;
             // Start from the default typeface's parts so that any part the props leave unset keeps
             // its default value.
-            FontFamily fontFamily = _typeface.FontFamily;
+            System.Windows.Media.FontFamily fontFamily = _typeface.FontFamily;
             FontStretch fontStretch = _typeface.Stretch;
             FontStyle fontStyle = _typeface.Style;
             FontWeight fontWeight = _typeface.Weight;

@@ -260,7 +260,7 @@ namespace ImageGear.Formats.Office.Internal {
                     theName.Val = family.Val;
                     result.Append(theName);
                 }
-                Color color = runProperty as Color;
+                DocumentFormat.OpenXml.Spreadsheet.Color color = runProperty as DocumentFormat.OpenXml.Spreadsheet.Color;
                 if (null != color) {
                     result.Append(color.CloneNode(true));
                 }

@@ -1,0 +1,45 @@
+// Written from its callers (part 186): no file of the part holds this class. It is the preset geometry
+// builder NYC.A hands out for a rectangle (a:prstGeom prst="rect"). It is built like the other preset
+// builders (OctagonShape beside it): no guides of its own, a closed path through the shape box's four
+// corners (the box's left, top, right and bottom guides that OctagonShape reads), filled and stroked, and
+// the whole box as the text rectangle.
+namespace A
+{
+    using System.Collections.Generic;
+
+    internal class ETC : CNC
+    {
+        public ETC(YUC shape, System.Windows.Media.Transform transform, DocumentFormat.OpenXml.Drawing.AdjustValueList adjustValues, ZYC settings) : base(shape, transform, adjustValues, settings)
+        {
+        }
+
+        protected override ICollection<NopiPathItem> T(ICollection<NopiElement> handles)
+        {
+            double left = this.X(JZC.B(1515));
+            double right = this.X(JZC.B(1518));
+            double top = this.Y(JZC.B(1113));
+            double bottom = this.Y(JZC.B(2094));
+
+            // text rectangle
+            this.V.Left = this.Formula.E(JZC.B(1515));
+            this.V.Top = this.Formula.E(JZC.B(1113));
+            this.V.Right = this.Width - this.Formula.E(JZC.B(1518));
+            this.V.Bottom = this.Height - this.Formula.E(JZC.B(2094));
+
+            // shape
+            GVC path = GVC.HE(this.Shape.BindingElement, null);
+            path.IsClosed = true;
+            path.EF();
+            path.TC(left, top, true);
+            path.HF(right, top, true);
+            path.HF(right, bottom, true);
+            path.HF(left, bottom, true);
+            path.GF(this.ShapeTransform);
+            path.FF();
+            path.QC();
+            List<NopiPathItem> paths = new List<NopiPathItem>(1);
+            paths.Add(new NopiPathItem(path, true, DocumentFormat.OpenXml.Drawing.PathFillModeValues.Norm));
+            return paths;
+        }
+    }
+}
