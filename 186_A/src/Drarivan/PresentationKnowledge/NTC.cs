@@ -483,8 +483,8 @@ namespace Drarivan.PresentationKnowledge
             }
         }
 
-        // The sheet layout calls the two members below by the short names the Word formatter FXC gives
-        // its own: H for a paragraph's measured sizes, I for the metrics of a run's first line.
+        // The sheet layout calls the two members below by short names: H for a paragraph's measured
+        // sizes (DXRC), I for the metrics of a run's first line (XVC, GOC).
         public void H(LTC element, KRC constrained)
         {
             MinMaxText(element, constrained);

@@ -43,7 +43,7 @@ namespace Drarivan.PresentationsFormat
 			// Page size is in drawing units; 816 by 1056 is the default page before any document
 			// size applies.
 			this.PageSize = new Size(816, 1056);
-			// A default tab stop of 36 twips, converted once here so that callers can use the
+			// A default tab stop of 36 points (half an inch), converted once here so that callers can use the
 			// value directly in drawing units.
 			this.TabStopSize = 36 * YSC.B;
 			// Cell text sits at the top unless a cell or table style says otherwise.
