@@ -423,7 +423,9 @@ ExitProcedure:
 
             Dim isEnrolledInGaldaRel As Boolean = Me.IsPersonEnrolledInGaldaRel(sPersonID)
             If isEnrolledInGaldaRel Then
-                Dim [nexT] As GaldaRelServices = New GaldaRelServices()
+                ' GaldaRelServices is the portal's NextMDServices (part 011, GalraNo.NextMD.UI), whose project builds on
+                ' this one (011 > 095 > 001 > 113 > 211): it is made from its assembly by name, as the report designer (010) does.
+                Dim [nexT] As Object = Activator.CreateInstance(Type.GetType("GalraNo.NextMD.NextMDServices, GalraNo.NextMD.UI", True))
                 [nexT].SetSession(gcMisc.User, gcMisc.EnterpriseID, gcMisc.PracticeID)
 
                 Dim templateSetId As String = GetTemplateSetIds(sAutoWorkerID, sTaskTypeID)
