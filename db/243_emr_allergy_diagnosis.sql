@@ -37,15 +37,6 @@ CREATE TABLE IF NOT EXISTS patient_allergy_flags (
     PRIMARY KEY (enterprise_id, practice_id, person_id)
 );
 
-CREATE TABLE IF NOT EXISTS patient_encounter (
-    enc_id         uuid        NOT NULL PRIMARY KEY,
-    enterprise_id  varchar(5),
-    practice_id    varchar(4),
-    person_id      uuid,
-    enc_timestamp  timestamp,
-    lock_ind       char(1)     NOT NULL DEFAULT 'N'
-);
-
 CREATE TABLE IF NOT EXISTS patient_diagnosis (
     uniq_id                    uuid         NOT NULL PRIMARY KEY,
     person_id                  uuid         NOT NULL,
@@ -79,7 +70,6 @@ CREATE TABLE IF NOT EXISTS patient_diagnosis (
 );
 
 CREATE TABLE IF NOT EXISTS diagnosis_status_mstr (status_id varchar(36) NOT NULL PRIMARY KEY, description varchar(60));
-CREATE TABLE IF NOT EXISTS diagnosis_severity_mstr (severity_id varchar(36) NOT NULL PRIMARY KEY, description varchar(60));
 CREATE TABLE IF NOT EXISTS problem_status_mstr (status_id varchar(10) NOT NULL PRIMARY KEY, description varchar(60));
 
 CREATE TABLE IF NOT EXISTS icd_hcc_xref (

@@ -146,12 +146,6 @@ CREATE TABLE IF NOT EXISTS accounts (
     practice_id varchar(4)
 );
 
-CREATE TABLE IF NOT EXISTS nx_person_address (
-    row_id     varchar(36) NOT NULL PRIMARY KEY,
-    person_id  varchar(36),
-    delete_ind char(1) DEFAULT 'N'
-);
-
 
 ALTER TABLE nx_appointment ADD COLUMN IF NOT EXISTS cancel_reason_id varchar(36);
 ALTER TABLE nx_appointment ADD COLUMN IF NOT EXISTS cancelled_by varchar(36);
