@@ -72,6 +72,23 @@ namespace ImageGear.Xmp.Tests
             Assert.Equal(new[] { "claims", "scan" }, new[] { subjects[0].InnerText, subjects[1].InnerText });
         }
 
+        // The typed schema properties of the page's XMP accessor read the tree the codec builds.
+        [Fact]
+        public void TheTypedSchemasReadThePacketTheCodecRead()
+        {
+            RegisterXmpAccessor();
+            ImGearMetadataHead head = TiffHead();
+            ImGearMetadataTree tree = (ImGearMetadataTree)XmpCodec.GetMethod("ParseXmpTree", Any)
+                .Invoke(null, new object[] { new MemoryStream(Encoding.UTF8.GetBytes(Packet)) });
+            XmpCodec.GetMethod("SetXmpTree", Any).Invoke(null, new object[] { head, tree });
+
+            var xmp = (ImageGear.Formats.XMP.ImGearXMPMetadataRoot)head.XMP;
+
+            Assert.Equal("Scanner 7", xmp.Basic.CreatorTool.Value);
+            var subject = xmp.DublinCore.Subject;
+            Assert.Equal(new[] { "claims", "scan" }, new[] { subject[0].Value, subject[1].Value });
+        }
+
         // Setting no accessor takes the XMP off the page.
         [Fact]
         public void SettingNoXmpAccessorRemovesTheXmpFromThePage()

@@ -22,26 +22,28 @@ public enum ImGearXMPTagIDs
 	Struct,
 	Qualifiers,
 	Qualifier,
-	// Named by 187's XMP codec, which builds its own trees with them (new values, only uniqueness
-	// matters).
-	IGXMP_Schema,
-	IGXMP_ChildList,
-	IGXMP_Group,
-	IGXMP_Prefix,
-	IGXMP_Properties,
-	IGXMP_PropName,
-	IGXMP_PropValue,
-	IGXMP_PropSimpleValue,
-	IGXMP_PropOneValStruct,
-	IGXMP_PropArrayBag,
-	IGXMP_PropArraySeq,
-	IGXMP_PropArrayAlt,
-	IGXMP_ArrayItem,
-	IGXMP_Qualifier,
-	IGXMP_Field,
-	IGXMP_Lang,
 	// Named by the schema accessors (parts 073/234): the root of a schema's own tree and a qualifier's
 	// name (new values, only uniqueness matters).
 	Global,
-	Name
+	Name,
+	// Named by 187's XMP codec, which comes from another version of the toolkit. Its own nodes have new
+	// values (only uniqueness matters); the rest name the same nodes as the members above, so that the
+	// schema accessors read the trees the codec builds: a schema's tree, its description, a property,
+	// its value, arrays and their items, and a namespace registration with its prefix and URI.
+	IGXMP_Prefix,
+	IGXMP_PropOneValStruct,
+	IGXMP_Qualifier,
+	IGXMP_Field,
+	IGXMP_Lang,
+	IGXMP_Schema = Global,
+	IGXMP_ChildList = Description,
+	IGXMP_Group = Property,
+	IGXMP_Properties = Namespace,
+	IGXMP_PropName = Prefix,
+	IGXMP_PropValue = URI,
+	IGXMP_PropSimpleValue = Value,
+	IGXMP_PropArrayBag = Bag,
+	IGXMP_PropArraySeq = Seq,
+	IGXMP_PropArrayAlt = Alt,
+	IGXMP_ArrayItem = Item
 }
