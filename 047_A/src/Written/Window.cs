@@ -40,7 +40,6 @@ namespace A
     {
         private readonly long width;
         private readonly long height;
-        private readonly WID parent;
         private readonly ZID position = new ZID();
         private PWD logic;
         private NND contentArea;
@@ -49,7 +48,6 @@ namespace A
         {
             this.width = width;
             this.height = height;
-            this.parent = parent;
             this.Logic = null;
         }
 
