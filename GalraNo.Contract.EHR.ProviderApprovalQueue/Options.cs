@@ -39,7 +39,7 @@ namespace GalraNo.Contract.EHR.ProviderApprovalQueue
         public bool KeepSignedIn { get; set; }
         public SortByType SortByType { get; set; }
         public SortOrder SortOrder { get; set; }
-        public DateTimeSortType DateTimeSortType { get; set; }
+        public DateTimeSortType DateTimeSortType { get; set; } = DateTimeSortType.Ascending;
         /// <summary>Minutes between refreshes (0: none).</summary>
         public int RefreshTimeout { get; set; }
         public bool ShowTestDescription { get; set; } = true;

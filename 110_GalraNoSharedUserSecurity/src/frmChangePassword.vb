@@ -590,7 +590,7 @@ Friend Class frmChangePassword
 
         Try
             'hash the password
-            sHashedPassword = oSHA1.GetHash(LCase(Me.moUserAccessToken.LoginID) & "<PASSWORD_SALT>" & Trim(txtPwdArray(1).Text), HashType.SHA1)
+            sHashedPassword = oSHA1.GetHash(LCase(Me.moUserAccessToken.LoginID) & ngHash & Trim(txtPwdArray(1).Text), HashType.SHA1)
 
             p_colParams.Add(New SmartParam("@user_id", System.Convert.ToInt32(Me.moUserAccessToken.UserID), ParameterDirection.Input))
             p_colParams.Add(New SmartParam("@archived_password", sHashedPassword, ParameterDirection.Input))
@@ -631,7 +631,7 @@ Friend Class frmChangePassword
         Try
 
             'hash the password
-            sHashedPassword = oSHA1.GetHash(LCase(Me.moUserAccessToken.LoginID) & "<PASSWORD_SALT>" & Trim(txtPwdArray(1).Text), HashType.SHA1)
+            sHashedPassword = oSHA1.GetHash(LCase(Me.moUserAccessToken.LoginID) & ngHash & Trim(txtPwdArray(1).Text), HashType.SHA1)
 
             p_colParams.Add(New SmartParam("@user_id", System.Convert.ToInt32(Me.moUserAccessToken.UserID), ParameterDirection.Input))
             p_colParams.Add(New SmartParam("@archived_password", sHashedPassword, ParameterDirection.Input))
@@ -918,7 +918,7 @@ Friend Class frmChangePassword
 
                 sNewPassword = txtPwdArray(PWD_ED_ARRAY.nNewPassword).Text
 
-                sOldPassword = oSha1.GetHash(LCase(Me.moUserAccessToken.LoginID) & "<PASSWORD_SALT>" & sNewPassword, HashType.SHA1)
+                sOldPassword = oSha1.GetHash(LCase(Me.moUserAccessToken.LoginID) & ngHash & sNewPassword, HashType.SHA1)
 
                 p_colParams.Add(New SmartParam("@user_id", System.Convert.ToInt32(Me.moUserAccessToken.UserID), ParameterDirection.Input))
 
@@ -977,7 +977,7 @@ Friend Class frmChangePassword
 
                 sNewPassword = txtPwdArray(PWD_ED_ARRAY.nNewPassword).Text
 
-                sNewPassword = oSha1.GetHash(LCase(Me.moUserAccessToken.LoginID) & "<PASSWORD_SALT>" & sNewPassword, HashType.SHA1)
+                sNewPassword = oSha1.GetHash(LCase(Me.moUserAccessToken.LoginID) & ngHash & sNewPassword, HashType.SHA1)
 
                 p_colParams.Add(New SmartParam("@password", sNewPassword, ParameterDirection.Input))
                 p_colParams.Add(New SmartParam("@modified_by", System.Convert.ToInt32(Me.moUserAccessToken.UserID), ParameterDirection.Input))
@@ -1090,7 +1090,7 @@ Friend Class frmChangePassword
 
                 sNewPassword = txtPIN(1).Text
 
-                sNewPassword = oSha1.GetHash("<PASSWORD_SALT>" & sNewPassword, HashType.SHA1)
+                sNewPassword = oSha1.GetHash(ngHash & sNewPassword, HashType.SHA1)
 
                 p_colParams.Clear()
 

@@ -44,7 +44,7 @@ namespace GalraNo.Engine.EHR.Email
 
         public bool GetComposeEmailPermission()
         {
-            return SecurityHelper.Instance.OperationAllowed(SecurityHelper.IDDMN_MAILCOMPOSE);
+            return SecurityHelper.Instance != null && SecurityHelper.Instance.OperationAllowed(SecurityHelper.IDDMN_MAILCOMPOSE);
         }
 
         /// <summary>
@@ -58,7 +58,7 @@ namespace GalraNo.Engine.EHR.Email
 
         public bool GetDeleteEmailPermission()
         {
-            return SecurityHelper.Instance.OperationAllowed(SecurityHelper.IDDMN_MAILDELETE);
+            return SecurityHelper.Instance != null && SecurityHelper.Instance.OperationAllowed(SecurityHelper.IDDMN_MAILDELETE);
         }
 
         /// <summary>

@@ -26,8 +26,8 @@ namespace GalraNo.Shared.AppAccess
             get
             {
                 StringBuilder _CCP = new StringBuilder();
-                char[] y = { 'S', 'E', 'C', 'R', 'E', 'T', '_', 'P', 'A', 'R', 'T', '3' };
-                char[] i = { 'S', 'E', 'C', 'R', 'E', 'T', '_', 'P', 'A', 'R', 'T', '4' };
+                char[] y = ClientCertificateSecret.C;
+                char[] i = ClientCertificateSecret.D;
                 for (int chars = 0; chars < 12; chars++)
                 {
                     _CCP.Append(y[chars]);

@@ -2,6 +2,7 @@ using System;
 using GalraNo.Data;
 using GalraNo.Engine.UserAuthentication;
 using GalraNo.Manager.UserAuthentication;
+using GalraNo.Shared.UserSecurity;
 using Xunit;
 
 namespace GalraNo.Authentication.Tests
@@ -59,6 +60,18 @@ namespace GalraNo.Authentication.Tests
         }
 
         [Fact]
+        public void PasswordStoredByTheEngineSignsInThroughTheSignOnToo()
+        {
+            UserSecurityDBClient.DbDsn = "Interface58UD2";
+            UserSecurityDBClient.DbUser = "testuser";
+            UserSecurityDBClient.DbPwd = "<password>";
+            var token = new ZENREROUserAccessToken();
+
+            Assert.Equal(ZENREROUserAccessToken.USER_VALIDATION_ERROR_CODES.VALIDATION_SUCCESSFUL, token.VerifyUser("jdoe", "Secret#1", "0001", true));
+            Assert.Equal(FirstUser.ToString(), token.UserID);
+        }
+
+        [Fact]
         public void WrongPasswordOtherPracticeOrDeletedUserIsRefused()
         {
             Assert.False(manager.AuthenticateGalraNoDatabaseUser("jdoe", "secret#1", "0001"));
@@ -72,7 +85,7 @@ namespace GalraNo.Authentication.Tests
             var engine = new EncryptPasswordEngine();
             Assert.Equal(engine.EncryptedPassword("jdoe", "Secret#1"), engine.EncryptedPassword("JDoe", "Secret#1"));
             Assert.NotEqual(engine.EncryptedPassword("jdoe", "Secret#1"), engine.EncryptedPassword("asmith", "Secret#1"));
-            Assert.Equal(64, engine.EncryptedPassword("jdoe", "Secret#1").Length);
+            Assert.Equal(40, engine.EncryptedPassword("jdoe", "Secret#1").Length);
         }
 
         [Fact]

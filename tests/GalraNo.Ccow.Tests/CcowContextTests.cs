@@ -83,6 +83,31 @@ namespace GalraNo.Ccow.Tests
         }
 
         [Fact]
+        public void OptionsOfANewInstallationAreSavedAndReadBack()
+        {
+            Open().Dispose();
+            CcowConfiguration options = new CcowConfiguration();
+            options.LoadOptionsFromDatabase();
+            string emrLabel = options.EmrLabel;
+            try
+            {
+                options.EmrLabel = "CLINIC EMR";
+                options.SaveOptionsToDatabase(1);
+
+                CcowConfiguration read = new CcowConfiguration();
+                read.LoadOptionsFromDatabase();
+                Assert.Equal("CLINIC EMR", read.EmrLabel);
+                Assert.Equal("user.user_name", read.CcowUserIdSource);
+                Assert.Equal("person.person_nbr", read.PatientIdField);
+            }
+            finally
+            {
+                options.EmrLabel = emrLabel;
+                options.SaveOptionsToDatabase(1);
+            }
+        }
+
+        [Fact]
         public void JoinRefusesAMalformedPasscodeAndJoinsNothingWithCcowOff()
         {
             CcowHelper helper = new CcowHelper(enumCcowHelperProduct.EPM, new CcowConfiguration());

@@ -3,6 +3,7 @@ using System.IO;
 using System.Text;
 using GalraNo.Data;
 using GalraNo.EMR.Data;
+using GalraNo.EMR.Security;
 using GalraNo.Engine.EHR.Email;
 using Xunit;
 
@@ -38,6 +39,17 @@ namespace GalraNo.EMR.Tests
                 Assert.Equal(Database.Recipient, row[0]["created_by"].GetInt32());
                 Assert.Equal(Database.Recipient, row[0]["modified_by"].GetInt32());
             }
+        }
+
+        [Fact]
+        public void WithoutASignedInUserEveryEmailRightIsRefused()
+        {
+            SecurityHelper.Instance = null;
+            var prefs = new EmailPreferencesEngine(Database.Enterprise, Database.Practice, Database.Recipient.ToString());
+
+            Assert.False(prefs.GetComposeEmailPermission());
+            Assert.False(prefs.GetAddEmailPermission());
+            Assert.False(prefs.GetDeleteEmailPermission());
         }
 
         [Fact]

@@ -4,8 +4,8 @@ Imports GalraNo.Shared.UserSecurity
 ''' <summary>
 ''' The login screen as the programs open it (ZENREROUserAccessToken.GetLoginScreen), filled in and
 ''' submitted by the test once it is shown. After a refused logon the screen logs the attempt as a
-''' significant event, whose database set-up reads the Windows directory through kernel32
-''' (170 ReadIniSettings): that is as far as the screen runs here.
+''' significant event, whose statement joins strings with T-SQL's + (not taken by PostgreSQL until the
+''' shared T-SQL translation reaches GalraNo.Data): that is as far as the screen runs here.
 ''' </summary>
 Public Class LoginScreenTests
     Private Const UserId As Integer = 91002
@@ -59,13 +59,13 @@ Public Class LoginScreenTests
             Assert.True(wrong.Shown)
             Assert.False(wrong.Result)
             Assert.DoesNotContain(closer.Messages, Function(m) m.Contains("License Validation Failed"))
-            Assert.IsType(Of DllNotFoundException)(wrong.Failure)
-            Assert.Contains("kernel32", wrong.Failure.Message)
+            Assert.IsType(Of GalraNo.Data.SmartDBException)(wrong.Failure)
+            Assert.Contains("character varying +", wrong.Failure.Message)
 
             Dim right As Attempt = SignOn(Password)
             Assert.False(right.Result)
             Assert.Contains(closer.Messages, Function(m) m.Contains("License Validation Failed"))
-            Assert.IsType(Of DllNotFoundException)(right.Failure)
+            Assert.IsType(Of GalraNo.Data.SmartDBException)(right.Failure)
         End Using
     End Sub
 End Class

@@ -19,8 +19,8 @@ namespace GalraNo.Shared.AppAccess.SamlConsumer
             get
             {
                 StringBuilder _CCP = new StringBuilder();
-                char[] xp = { 'S', 'E', 'C', 'R', 'E', 'T', '_', 'P', 'A', 'R', 'T', '2' };
-                char[] xn = { 'S', 'E', 'C', 'R', 'E', 'T', '_', 'P', 'A', 'R', 'T', '1' };
+                char[] xp = ClientCertificateSecret.B;
+                char[] xn = ClientCertificateSecret.A;
                 // The bound of 12 must match the length of both arrays, or indexing throws.
                 for (int i = 0; i < 12; i++)
                 {

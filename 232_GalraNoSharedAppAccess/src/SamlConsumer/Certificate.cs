@@ -63,8 +63,7 @@ namespace GalraNo.Shared.AppAccess.SamlConsumer
         /// </summary>
         public X509Certificate2 GetCert(byte[] bytes)
         {
-            X509Certificate2 certificate = new X509Certificate2();
-            certificate.Import(bytes);
+            X509Certificate2 certificate = new X509Certificate2(bytes);
             return certificate;
         }
 
