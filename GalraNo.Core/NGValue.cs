@@ -54,7 +54,11 @@ namespace GalraNo.Core
 
         public override string ToString()
         {
-            return IsNull ? string.Empty : Convert.ToString(Value, CultureInfo.CurrentCulture);
+            if (IsNull)
+                return string.Empty;
+            // A binary column holds text its writers stored as ASCII bytes: it reads back as that text.
+            byte[] bytes = Value as byte[];
+            return bytes != null ? System.Text.Encoding.ASCII.GetString(bytes) : Convert.ToString(Value, CultureInfo.CurrentCulture);
         }
 
         public string ToString(string format)

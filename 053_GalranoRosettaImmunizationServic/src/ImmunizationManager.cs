@@ -641,8 +641,7 @@ namespace Galrano.Rosetta.ImmunizationService
 			IMessageElement financialClassList = pV1Group.GetElementAt("FinancialClass");
 			if (financialClassList.Count > 0)
 			{
-				financialClassList.GetElementAt(0);
-				string effectiveDate = financialClassList.GetElementAt("EffectiveDate").Value;
+				string effectiveDate = financialClassList.GetElementAt(0).GetElementAt("EffectiveDate").Value;
 				if (effectiveDate != string.Empty)
 				{
 					vfcEffectiveDate = DateTime.ParseExact(effectiveDate, "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture);

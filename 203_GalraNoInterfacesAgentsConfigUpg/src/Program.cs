@@ -22,7 +22,7 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade
                 // dialog.
                 AgentsConfigUpgradeMgr acUpgradeMgr = new AgentsConfigUpgradeMgr(configFile,null);
                 var upgradeResult = acUpgradeMgr.Upgrade();
-                if (upgradeResult.Status != GalraNo.Hie.Configuration.UpgradeResult.UpgradeResultStatus.NotNecessaryAtVersion)
+                if (upgradeResult.Status != GalraNo.Hie.Configuration.UpgradeResult.UpgradeResultStatus.None)
                 {
                     var upgradeMgrResult = upgradeResult.RenderedReport;
 

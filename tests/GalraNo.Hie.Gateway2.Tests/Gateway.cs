@@ -71,10 +71,11 @@ namespace GalraNo.Hie.Gateway2.Tests
         <Version>V2</Version>
         <V2>
           <Hl7V2SubVersion>Hl7</Hl7V2SubVersion>
+          <ProcessorType>GalraNoMPI</ProcessorType>
           <UseAudit>false</UseAudit>
-          <PixFeedTransport><Ip>127.0.0.1</Ip><Port>{1}</Port><Timeout>10</Timeout><TransportType>TcpClientMllp</TransportType></PixFeedTransport>
-          <PixQueryTransport><Ip>127.0.0.1</Ip><Port>{1}</Port><Timeout>10</Timeout><TransportType>TcpClientMllp</TransportType></PixQueryTransport>
-          <PdqQueryTransport><Ip>127.0.0.1</Ip><Port>{1}</Port><Timeout>10</Timeout><TransportType>TcpClientMllp</TransportType></PdqQueryTransport>
+          <PixFeedTransport><Ip>127.0.0.1</Ip><Port>{1}</Port><Timeout>10000</Timeout><TransportType>TcpClientMllp</TransportType></PixFeedTransport>
+          <PixQueryTransport><Ip>127.0.0.1</Ip><Port>{1}</Port><Timeout>10000</Timeout><TransportType>TcpClientMllp</TransportType></PixQueryTransport>
+          <PdqQueryTransport><Ip>127.0.0.1</Ip><Port>{1}</Port><Timeout>10000</Timeout><TransportType>TcpClientMllp</TransportType></PdqQueryTransport>
           <MessageHeader>
             <Sending><ApplicationName>GALRANO</ApplicationName><Facility>LOCAL</Facility></Sending>
             <Receiving><ApplicationName>PIXMGR</ApplicationName><Facility>LOCAL</Facility></Receiving>

@@ -99,6 +99,32 @@ namespace GalraNo.Immunization.Tests
             return texts;
         }
 
+        // FindOrder opens laid out: every control has its place and size on the form, none covers another, and the
+        // labels, buttons and the list's shown columns carry their texts.
+        [Fact]
+        public void FindOrder_Opens_WithItsControlsLaidOutAndNamed()
+        {
+            Ready();
+            using (FindOrder form = new FindOrder())
+            {
+                form.Show();
+                Assert.Equal("Find Order", form.Text);
+                List<Control> controls = form.Controls.Cast<Control>().ToList();
+                Assert.Equal(35, controls.Count);
+                foreach (Control c in controls)
+                {
+                    Assert.True(c.Width > 0 && c.Height > 0 && form.ClientRectangle.Contains(c.Bounds), c.Name + " is not on the form: " + c.Bounds);
+                    if (c is Label && c.Name != "lblLine1" || c is Button)
+                        Assert.False(string.IsNullOrEmpty(c.Text), c.Name + " has no text");
+                    foreach (Control other in controls)
+                        Assert.True(c == other || !c.Bounds.IntersectsWith(other.Bounds), c.Name + " covers " + other.Name);
+                }
+                foreach (ColumnHeader column in Field<ListView>(form, "lvOrders").Columns)
+                    Assert.False(column.Width > 0 && string.IsNullOrEmpty(column.Text), "a shown column has no text");
+                Assert.Equal("Order #", Field<ListView>(form, "lvOrders").Columns[0].Text);
+            }
+        }
+
         // The search by the patient's last name lists the order; OK hands it back with its patient and provider.
         [Fact]
         public void FindOrder_ByPatientName_ReturnsTheOrder()

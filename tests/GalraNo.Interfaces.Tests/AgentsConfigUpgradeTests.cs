@@ -120,6 +120,44 @@ namespace GalraNo.Interfaces.Tests
             Assert.Equal(before, File.ReadAllText(path));
         }
 
+        // The program re-run beside a file already at the last version writes (and opens) no report.
+        [Fact]
+        public void The_program_rerun_on_an_up_to_date_file_writes_no_report()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "agents-config-upgrade-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            try
+            {
+                string exe = typeof(AgentsConfigUpgradeMgr).Assembly.Location;
+                File.Copy(exe, Path.Combine(dir, Path.GetFileName(exe)));
+                WriteConfig("1.2", "AgentStoppedAlert");
+                File.Copy(path, Path.Combine(dir, ConfigFilePath.ConfigFileName));
+                string before = File.ReadAllText(path);
+
+                var start = new System.Diagnostics.ProcessStartInfo("mono", "\"" + Path.Combine(dir, Path.GetFileName(exe)) + "\"")
+                {
+                    WorkingDirectory = dir,
+                    UseShellExecute = false
+                };
+                start.EnvironmentVariables["MONO_PATH"] = Path.GetDirectoryName(exe);
+                start.EnvironmentVariables["MONO_IOMAP"] = "all";
+                using (var program = System.Diagnostics.Process.Start(start))
+                {
+                    bool ended = program.WaitForExit(30000);
+                    if (!ended) program.Kill();
+                    Assert.True(ended, "the program did not end (a report opened or a message shown)");
+                    Assert.Equal(0, program.ExitCode);
+                }
+
+                Assert.Empty(Directory.GetFiles(dir, "AgentConfigUpgradeReport*.htm"));
+                Assert.Equal(before, File.ReadAllText(Path.Combine(dir, ConfigFilePath.ConfigFileName)));
+            }
+            finally
+            {
+                Directory.Delete(dir, true);
+            }
+        }
+
         [Fact]
         public void A_missing_config_file_is_refused()
         {
