@@ -2,8 +2,9 @@
 // the file uses and no part holds: the format's identity in the format list, the fields the header
 // records give (size from rpelcnt, orientation from rorient, resolution from rdens), the 128-byte
 // records of the header block, the record name table's entries, and the writing of a page. A CALS
-// page is CCITT Group 4 coded (187's encoder would code it: CcittPageEncoder), after its 2048-byte header
-// block; the writing of that block is not in the files, so writing stops there with an error.
+// page is CCITT Group 4 coded (187's encoder codes it: CcittPageEncoder), after its 2048-byte header
+// block, which is written from the format's public layout (CALS raster type 1): sixteen records of 128
+// bytes, each a keyword, a colon, a space and its value, padded with spaces; records past notes are blank.
 using ImageGear.Core;
 using ImageGear.Formats;
 
@@ -27,7 +28,57 @@ namespace ImageFormats
             {
                 if (savingParams == null)
                     ImGearException.ThrowError(ImGearErrorCodes.INVALID_COMPRESSION, "The image is incompatible with the output format and/or compression.");
-                ImGearException.ThrowError(ImGearErrorCodes.NOT_IMPLEMENTED_YET, "The CALS header block writer that this writer calls is not in the files.");
+                WriteHeaderBlock(page, stream);
+                // Coded for the reader's decoding: the palette's first entry black, inverted where it is white.
+                ImGearRGBQuad[] palette = page.DIB.Palette;
+                CcittPageEncoder.Encode(stream, page, savingParams, App.Core.TiffCodec.TiffGroup34Types.G4, palette != null && palette.Length > 0 && palette[0].Red != 0);
+            }
+        }
+
+        // The 2048-byte header block: the records the reader parses (rtype 1, rorient, rpelcnt, rdens) from the
+        // page, NONE for the document records, then blank records.
+        private static void WriteHeaderBlock(ImGearRasterPage page, EndianStream stream)
+        {
+            int ro, co;
+            switch (page.Orientation == null ? ImGearOrientationModes.TOP_LEFT : page.Orientation.Value)
+            {
+                case ImGearOrientationModes.BOTTOM_LEFT: ro = 270; co = 270; break;
+                case ImGearOrientationModes.LEFT_TOP: ro = 270; co = 90; break;
+                case ImGearOrientationModes.RIGHT_BOTTOM: ro = 90; co = 270; break;
+                case ImGearOrientationModes.BOTTOM_RIGHT: ro = 90; co = 90; break;
+                case ImGearOrientationModes.TOP_RIGHT: ro = 180; co = 270; break;
+                case ImGearOrientationModes.RIGHT_TOP: ro = 180; co = 90; break;
+                case ImGearOrientationModes.LEFT_BOTTOM: ro = 0; co = 90; break;
+                default: ro = 0; co = 270; break;
+            }
+            IImGearResolution res = page.DIB.ImageResolution;
+            int density = res.XDenominator == 0 ? res.XNumerator : res.XNumerator / res.XDenominator;
+
+            string[] records = new string[]
+            {
+                SOURCE_DOC_ID_HEADER + ": NONE",
+                DEST_DOC_ID_HEADER + ": NONE",
+                TEXT_FILE_ID_HEADER + ": NONE",
+                FIGURE_ID_HEADER + ": NONE",
+                SOURCE_GRAPHIC_HEADER + ": NONE",
+                DOC_CLS_HEADER + ": NONE",
+                RASTER_TYPE_HEADER + ": 1",
+                string.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}: {1:000},{2:000}", ORIENTATION_HEADER, ro, co),
+                string.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}: {1:000000},{2:000000}", PEL_COUNT_HEADER, page.DIB.Width, page.DIB.Height),
+                string.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}: {1:0000}", DENSITY_HEADER, density),
+                NOTES_HEADER + ": NONE"
+            };
+            for (int i = 0; i < 16; i++)
+            {
+                byte[] record = new byte[128];
+                for (int j = 0; j < record.Length; j++)
+                    record[j] = (byte)' ';
+                if (i < records.Length)
+                {
+                    byte[] text = TextCodec.GetDefaultBytes(records[i]);
+                    System.Array.Copy(text, record, System.Math.Min(text.Length, record.Length));
+                }
+                stream.WriteBytes(record);
             }
         }
 

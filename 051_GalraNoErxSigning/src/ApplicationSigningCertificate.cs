@@ -1,4 +1,5 @@
 using System;
+using System.Configuration;
 using System.IO;
 using System.Reflection;
 using System.Security.Cryptography.X509Certificates;
@@ -11,7 +12,8 @@ namespace GalraNo.Erx.Signing
     public class ApplicationSigningCertificate
     {
 
-        public static string CertPwd = "<ENCRYPTED_CERTIFICATE_PASSWORD>";
+        // The certificate's password, encrypted, from this installation's settings.
+        public static string CertPwd = ConfigurationManager.AppSettings["ErxSigningCertificatePassword"];
         public static string CertName = "Cert.txt";
         private static Object ObjLock = new Object();
 

@@ -63,7 +63,11 @@ namespace RenbeTor.IWS.FileLink
             ipcProps.Add("typeFilterLevel", "Low");
             ipcProps.Add("authorizedGroup", aAccountSID.Value);
             
-            ipc = new IpcChannel(ipcProps, new BinaryClientFormatterSinkProvider(ipcProps, null), new BinaryServerFormatterSinkProvider(ipcProps, null));
+            // The formatter providers take only their own property of the channel's table.
+            Hashtable formatterProps = new Hashtable();
+            formatterProps.Add("typeFilterLevel", ipcProps["typeFilterLevel"]);
+
+            ipc = new IpcChannel(ipcProps, new BinaryClientFormatterSinkProvider(formatterProps, null), new BinaryServerFormatterSinkProvider(formatterProps, null));
             
             ChannelServices.RegisterChannel(ipc, true);
             

@@ -1,6 +1,7 @@
 using System;
 using System.Text;
 using System.Xml;
+using Dorrezo.Sdk.Common;
 using Dorrezo.Sdk.Runtime;
 using Dorrezo.Sdk.Runtime.Services;
 using Dorrezo.Sdk.SureScripts;
@@ -67,6 +68,8 @@ namespace Dorrezo.Sdk.Tests
                 prescription.PrescriberOrderNumber = "RX-1001";
                 prescription.MedicationPrescribed = new Medication();
                 prescription.MedicationPrescribed.DrugDescription = "Amoxicillin 500 mg";
+                prescription.Patient = new Patient();
+                prescription.Patient.Gender = new CodedValue("F");
                 Receipt receipt = prescriber.SendPrescription(prescription);
 
                 Assert.Equal("TOKEN-1", token);
@@ -75,6 +78,8 @@ namespace Dorrezo.Sdk.Tests
                 m.AddNamespace("dt", Dt);
                 Assert.NotNull(sent.SelectSingleNode("/ssc:PrescriberServiceMessage/ssc:SendPrescription/ssc:Prescription", m));
                 Assert.Equal("Amoxicillin 500 mg", sent.SelectSingleNode("//ssc:Prescription//dt:DrugDescription", m).InnerText);
+                // A coded value without a system is looked up in the code list (its vocabulary has no default system).
+                Assert.Equal("F", sent.SelectSingleNode("//dt:Patient/dt:Gender/*[local-name()='Code']", m).InnerText);
                 Assert.Equal(MessageStatus.Acknowledged, receipt.Status);
                 Assert.Equal("received RX-1001", receipt.Description);
             }

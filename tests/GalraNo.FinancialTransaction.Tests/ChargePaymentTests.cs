@@ -23,6 +23,9 @@ namespace GalraNo.FinancialTransaction.Tests
         private readonly Guid encounterId = Guid.NewGuid();
         private readonly Guid personId = Guid.NewGuid();
         private readonly Guid payerId = Guid.NewGuid();
+        private readonly Guid libraryId = Guid.NewGuid();
+        private readonly Guid locationId = Guid.NewGuid();
+        private readonly Guid providerId = Guid.NewGuid();
 
         public ChargePaymentTests()
         {
@@ -44,6 +47,13 @@ namespace GalraNo.FinancialTransaction.Tests
             db.ExecuteNonQuery("DELETE FROM charges WHERE practice_id = @p", new SmartParam("@p", Practice));
             db.ExecuteNonQuery("DELETE FROM patient_procedure WHERE practice_id = @p", new SmartParam("@p", Practice));
             db.ExecuteNonQuery("DELETE FROM patient_encounter WHERE enc_id = @e", new SmartParam("@e", encounterId));
+            db.ExecuteNonQuery("DELETE FROM financial_trans_result WHERE practice_id = @p", new SmartParam("@p", Practice));
+            db.ExecuteNonQuery("DELETE FROM enterprise_prefs WHERE enterprise_id = 'E9901'");
+            db.ExecuteNonQuery("DELETE FROM practice_tax WHERE practice_id = @p", new SmartParam("@p", Practice));
+            db.ExecuteNonQuery("DELETE FROM practice_misc WHERE practice_id = @p", new SmartParam("@p", Practice));
+            db.ExecuteNonQuery("DELETE FROM service_item_mstr WHERE service_item_lib_id = @l", new SmartParam("@l", libraryId));
+            db.ExecuteNonQuery("DELETE FROM cpt4_code_mstr WHERE cpt4_code_id = 'T9921'");
+            db.ExecuteNonQuery("DELETE FROM library_mstr WHERE library_id = @l", new SmartParam("@l", libraryId));
         }
 
         private ChargeData NewCharge(decimal amount)
@@ -167,24 +177,47 @@ namespace GalraNo.FinancialTransaction.Tests
         // The payment job as the program joins it: a payment on a posted charge, then 194's manager
         // recalculates the charge (113's charge screens call RecalculateChargeForEncounter) through 114's
         // engines and 036's data access. None of 194, 114 and 036 has a member that writes a payment, so
-        // the payment line is the posting screens' (above). The job stops at the manager's first step:
-        // 036 reads the encounter's whole patient_encounter row, whose billing columns (cob1_payer_id
-        // the first of them) the local schema does not have.
+        // the payment line is the posting screens' (above). A self-pay encounter of the test's own
+        // enterprise and practice: its library prices the item, the practice has taxes off.
         [Fact]
-        public void ManagerRecalculationOfAPaidChargeStopsAtTheEncounterRead()
+        public void ManagerRecalculatesAPaidCharge()
         {
             var engine = new ChargeEngine();
             var charge = NewCharge(100m);
-            engine.CalculateBucketsForANewCharge(charge, payerId);
+            charge.EnterpriseId = "E9901";
+            charge.ServiceItemLibraryId = libraryId;
+            charge.LocationId = locationId;
+            charge.RenderingId = providerId;
+            engine.CalculateBucketsForANewCharge(charge, null);
             Assert.True(engine.AddPatientProceduresAndChargesForNewRentalEnc(new[] { charge }, new[] { ProcedureFor(charge) }));
             PostPayment(charge, -60m);
-            db.ExecuteNonQuery("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr) VALUES (@e, '00001', @p, @person, 1)",
-                new SmartParam("@e", encounterId), new SmartParam("@p", Practice), new SmartParam("@person", personId));
+            var posted = engine.GetChargeById(charge.ChargeId);
+            posted.PatientAmt = posted.LineItemBalance;
+            engine.UpdateChargeAmounts(new[] { posted });
+            db.ExecuteNonQuery("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, location_id, rendering_provider_id) VALUES (@e, 'E9901', @p, @person, 1, @t, @loc, @prov)",
+                new SmartParam("@e", encounterId), new SmartParam("@p", Practice), new SmartParam("@person", personId),
+                new SmartParam("@t", new DateTime(2024, 3, 4)),
+                new SmartParam("@loc", locationId.ToString()), new SmartParam("@prov", providerId.ToString()));
+
+            db.ExecuteNonQuery("INSERT INTO library_mstr (library_id, description, delete_ind) VALUES (@l, 'Test fees', 'N')", new SmartParam("@l", libraryId));
+            db.ExecuteNonQuery("INSERT INTO enterprise_prefs (enterprise_id) VALUES ('E9901') ");
+            db.ExecuteNonQuery("INSERT INTO practice_misc (practice_id, service_item_lib_id) VALUES (@p, @l)", new SmartParam("@p", Practice), new SmartParam("@l", libraryId));
+            db.ExecuteNonQuery("INSERT INTO practice_tax (practice_id, enable_tx_charges_ind) VALUES (@p, 'N')", new SmartParam("@p", Practice));
+            db.ExecuteNonQuery("INSERT INTO cpt4_code_mstr (cpt4_code_id, description) VALUES ('T9921', 'Office visit')");
+            db.ExecuteNonQuery("INSERT INTO service_item_mstr (service_item_lib_id, service_item_id, description, cpt4_code_id, current_price, eff_date, exp_date, delete_ind) " +
+                "VALUES (@l, '99213', 'Office visit', 'T9921', 120, '20200101', '20301231', 'N')", new SmartParam("@l", libraryId));
 
             var manager = new GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager();
-            var ex = Assert.Throws<IndexOutOfRangeException>(() => manager.RecalculateChargeForEncounter(charge.ChargeId, encounterId));
-            Assert.Equal("cob1_payer_id", ex.Message);
-            Assert.Equal(40m, engine.GetChargeById(charge.ChargeId).LineItemBalance);
+            var results = manager.RecalculateChargeForEncounter(charge.ChargeId, encounterId).ToList();
+
+            // The library's price (120) replaces the charge's 100; the paid 60 stays, the patient owes the rest.
+            Assert.DoesNotContain(results, r => r.Failure);
+            Assert.Contains(results, r => r.Code == "Q");
+            var recalculated = engine.GetChargeById(charge.ChargeId);
+            Assert.Equal(120m, recalculated.UnitPrice);
+            Assert.Equal(120m, recalculated.Amt);
+            Assert.Equal(60m, recalculated.LineItemBalance);
+            Assert.Equal(60m, recalculated.PatientAmt);
         }
 
         [Fact]

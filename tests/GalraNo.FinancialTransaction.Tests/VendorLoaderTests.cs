@@ -7,8 +7,8 @@ using Xunit;
 namespace GalraNo.FinancialTransaction.Tests
 {
     // The payment vendor loader (096): the vendor's settings file in the local directory names the
-    // processor plug-in, which is loaded from that directory. No processor plug-in is to be had, so
-    // the load finds nothing. The loader changes the process working directory; each test restores it.
+    // processor plug-in, which is loaded from that directory (here the card-processor stand-in). The
+    // loader changes the process working directory; each test restores it.
     public class VendorLoaderTests : IDisposable
     {
         private readonly string savedDirectory = Directory.GetCurrentDirectory();
@@ -35,15 +35,40 @@ namespace GalraNo.FinancialTransaction.Tests
             return new VendorPayment { VendorProcessor = vendor, CardNumber = "4111111111111111", Amount = "10.00" };
         }
 
+        // The card job: the TransFirst settings file and the plug-in it names (the card-processor stand-in,
+        // stubs/CardProcessor) in the local directory, as the program ships them; the stand-in reaches no
+        // processor and declines the sale, its void and a credit.
         [Fact]
-        public void PaymentStopsAtTheLoadOfAPlugInThatIsNotThere()
+        public void CardPaymentVoidAndCreditAreDeclinedByTheProcessor()
         {
-            WriteSettings("TransFirst.xml", "<vendor><filePath>TransFirstProcessor.dll</filePath></vendor>");
+            foreach (string file in new[] { "TransFirst.xml", "CardProcessor.dll" })
+                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, file), Path.Combine(localDirectory, file));
+            string declined = ((int)ETCCStatusCodes.mmDeclined).ToString();
+            var manager = new VendorManager();
 
-            var ex = Assert.Throws<ArgumentNullException>(() => new VendorManager().SubmitPayment(Payment(VendorType.TransFirst), localDirectory));
+            IVendorSubmitPaymentResponse sale = manager.SubmitPayment(Payment(VendorType.TransFirst), localDirectory);
+            Assert.Equal(declined, sale.Status);
+            Assert.Equal(ValidationErrorCodes.mmNone, sale.ValidationErrorCode);
 
-            Assert.Equal("assembly", ex.ParamName);
-            Assert.Equal(Path.GetFullPath(localDirectory), Path.GetFullPath(Directory.GetCurrentDirectory()));
+            var voided = new VendorVoidPayment { VendorProcessor = VendorType.TransFirst, VendorTransactionID = sale.VendorTransactionID, Amount = "10.00" };
+            Assert.Equal(declined, manager.SubmitVoid(voided, localDirectory).Status);
+            var credit = new VendorCreditPayment { VendorProcessor = VendorType.TransFirst, Amount = "10.00" };
+            Assert.Equal(declined, manager.SubmitCredit(credit, localDirectory).Status);
+        }
+
+        // A card number that fails the check digit never reaches the plug-in.
+        [Fact]
+        public void BadCardNumberIsDeclinedBeforeThePlugIn()
+        {
+            WriteSettings("TransFirst.xml", "<vendor><filePath>CardProcessor.dll</filePath></vendor>");
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CardProcessor.dll"), Path.Combine(localDirectory, "CardProcessor.dll"));
+            var payment = Payment(VendorType.TransFirst);
+            payment.CardNumber = "4111111111111112";
+
+            IVendorSubmitPaymentResponse response = new VendorManager().SubmitPayment(payment, localDirectory);
+
+            Assert.Equal(((int)ETCCStatusCodes.MessageVendorValidationDeclineErrorCode).ToString(), response.Status);
+            Assert.Equal(ValidationErrorCodes.BadCC, response.ValidationErrorCode);
         }
 
         [Fact]

@@ -64,5 +64,33 @@ namespace ImageGear.Formats3.Tests
             for (int y = 0; y < 8; y++)
                 Assert.Equal(row, new ArraySegment<byte>(Pages.Bits(page), y * 2, 2));
         }
+
+        // The CALS writer: the header block (public layout) from the page, then its rows coded as Group 4
+        // by part 187's encoder; the same codec reads the file back.
+        [Fact]
+        public void ACalsPageIsWrittenAndReadBack()
+        {
+            IImGearFormat cal = Pages.Format("ImageFormats.CalCodec");
+            ImGearRasterPage page = Pages.Make(16, 8, ImGearColorSpaceIDs.Indexed, new[] { 1 });
+            page.DIB.Palette = new ImGearRGBQuad[2];
+            page.DIB.Palette[1].Red = page.DIB.Palette[1].Green = page.DIB.Palette[1].Blue = 255;
+            page.DIB.ImageResolution = new ImGearResolution(300, 1, 300, 1, ImGearResolutionUnits.INCHES);
+            page.Orientation = new ImGearOrientation(ImGearOrientationModes.RIGHT_TOP);
+            Pages.SetRuns(page, y => new[] { 6, 0, 4 + y, 16, 16, 16 });
+            byte[] pixels = Pages.Bits(page);
+
+            byte[] file = Pages.Write(cal, page, ImGearCompressions.CCITT_G4);
+
+            Assert.Equal("srcdocid: NONE", Encoding.ASCII.GetString(file, 0, 128).TrimEnd());
+            Assert.Equal("rpelcnt: 000016,000008", Encoding.ASCII.GetString(file, 8 * 128, 128).TrimEnd());
+            Assert.True((bool)Pages.Call(cal, "CanBeDetected", Pages.Stream(file)));
+            object header = Pages.Header(cal, file);
+            object fields = header.GetType().GetField("fh").GetValue(header);
+            Assert.Equal(ImGearOrientationModes.RIGHT_TOP, fields.GetType().GetField("Orient").GetValue(fields));
+            Assert.Equal(300, ((ImGearResolution)fields.GetType().GetField("Res").GetValue(fields)).XNumerator);
+            ImGearRasterPage read = Pages.Make(16, 8, ImGearColorSpaceIDs.Grayscale, new[] { 1 });
+            Pages.Read(cal, file, read);
+            Assert.Equal(pixels, Pages.Bits(read));
+        }
     }
 }
