@@ -5,7 +5,7 @@ Imports GalraNo.Epm.Components.Odbc
 ' The insurance screens (060), started as their callers start them: ZENREROInsurance as the person
 ' lookup (094) and the encounter payer (139) do, with their own helpers handed in, and the encounter
 ' lookup as the eligibility benefit and financial info screens do. The EPM database object (170) is
-' not connected here (its start calls Windows), so each job is followed to the point where it first
+' not connected here (its connection waits for the SQL Server stand-in), so each job is followed to the point where it first
 ' needs the database.
 Public Class InsuranceTests
 

@@ -68,4 +68,28 @@ Public Class ReportLibraryTests
         Assert.Contains("This screen has received incorrect parameters!", seen(0))
     End Sub
 
+    ' Before a system report runs, the designer (010) has the report engine read its inclusion and
+    ' exclusion switch: NGCONFIG.INI in the Windows folder (222's folder lookup through shfolder,
+    ' which names the folder that WINDIR gives), key IE of [SetReportEngine] read through kernel32.
+    ' IE=N skips the patient inclusion/exclusion lists.
+    <Fact>
+    Public Sub InclusionExclusionIsSkippedWhenTheIniSaysN()
+        Dim sWinDir = IO.Path.Combine(IO.Path.GetTempPath(), "windir-" & Guid.NewGuid().ToString("N"))
+        Dim sOld = Environment.GetEnvironmentVariable("WINDIR")
+        IO.Directory.CreateDirectory(sWinDir)
+        Try
+            IO.File.WriteAllText(IO.Path.Combine(sWinDir, "NGCONFIG.INI"), "[ENVIRONMENT]" & vbCrLf & "IsDistributed=N" & vbCrLf & "[SetReportEngine]" & vbCrLf & "IE=n" & vbCrLf)
+            Environment.SetEnvironmentVariable("WINDIR", sWinDir)
+            Dim skip = GetType(ZALRONIXTopRpt).Assembly.GetType("GalraNo.Shared.ReportLibrary.modMain").GetField("gbSkipInclusionExclusion")
+            skip.SetValue(Nothing, False)
+
+            Call New ZALRONIXTopRpt().GetInclExclInfo()
+
+            Assert.True(CBool(skip.GetValue(Nothing)))
+        Finally
+            Environment.SetEnvironmentVariable("WINDIR", sOld)
+            IO.Directory.Delete(sWinDir, True)
+        End Try
+    End Sub
+
 End Class

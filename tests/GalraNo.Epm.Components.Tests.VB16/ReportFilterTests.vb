@@ -7,8 +7,8 @@ Imports GalraNo.Epm.Components.Reports.TempTables
 
 ' The report filter object (229) as the report designer (010) drives it: it gets the report's
 ' parts, Go runs the filter dialog (or, without DisplayFilter, its OK path silently), and the
-' edited parts are read back. Under Mono the dialog's load stops at the tab control, whose tab
-' switch calls user32's LockWindowUpdate; the tests go up to that point.
+' edited parts are read back. The dialog's tab control holds its redraw back around a tab switch
+' through user32's LockWindowUpdate, which here answers as a call with no effect.
 Public Class ReportFilterTests
 
     Private Shared Function NewFilter(ByVal oMisc As GalraNo.Epm.Components.Misc.MITAREXMisc,
@@ -49,12 +49,9 @@ Public Class ReportFilterTests
         Assert.Same(acCols(1), acBack(1))
     End Sub
 
-    ' Report-server run (batch login, silent, no dialog): Go loads the report's columns, totals and
-    ' filter tables into the form without raising.
-    <Fact>
-    Public Sub SilentRunLoadsTheReportWithoutRaising()
-        Dim oMisc As New GalraNo.Epm.Components.Misc.MITAREXMisc()
-        oMisc.SilentMode = True
+    ' A filter object holding a report's parts (columns, filter tables, filter fields), as the
+    ' designer hands them over for a run signed on through the batch login.
+    Private Shared Function NewReportFilter(ByVal oMisc As GalraNo.Epm.Components.Misc.MITAREXMisc) As MITAREXReportFilter
         Dim oSecurity As New GalraNo.Epm.Components.Security.MITAREXSecurity()
         oSecurity.LoginForBBP("0001", "Practice", "0001", "Enterprise", "")
         Dim oFilter = NewFilter(oMisc, oSecurity)
@@ -66,6 +63,34 @@ Public Class ReportFilterTests
         oFilter.ReportTempTables(acTbls)
         Dim acFlds(0) As MITAREXRptFilterFields
         oFilter.ReportFilterFields(acFlds)
+        Return oFilter
+    End Function
+
+    ' The filter dialog opens for the report, its tabs built, and Cancel closes it as cancelled.
+    <Fact>
+    Public Sub FilterDialogOpensAndCancels()
+        Dim oFilter = NewReportFilter(New GalraNo.Epm.Components.Misc.MITAREXMisc())
+        oFilter.DisplayFilter = True
+        Dim shown As New List(Of String)
+        UiDriver.Run(Function()
+                         oFilter.Go()
+                         Return True
+                     End Function,
+                     Sub(form)
+                         shown.Add(form.Text)
+                         UiDriver.Find(Of Button)(form, "cmdCancel").PerformClick()
+                     End Sub)
+        Assert.Equal(New String() {"GalraNo Report Filter: Charges"}, shown.ToArray())
+        Assert.True(oFilter.Cancelled)
+    End Sub
+
+    ' Report-server run (batch login, silent, no dialog): Go loads the report's columns, totals and
+    ' filter tables into the form without raising.
+    <Fact>
+    Public Sub SilentRunLoadsTheReportWithoutRaising()
+        Dim oMisc As New GalraNo.Epm.Components.Misc.MITAREXMisc()
+        oMisc.SilentMode = True
+        Dim oFilter = NewReportFilter(oMisc)
         oFilter.DisplayFilter = False
         oFilter.ReportCallBack = True
         Dim ex = Record.Exception(Sub() UiDriver.Run(Function()

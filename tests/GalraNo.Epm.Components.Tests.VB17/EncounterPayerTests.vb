@@ -4,8 +4,8 @@ Imports GalraNo.Epm.Components.Odbc
 
 ' The encounter payer (139), started as its callers start it: ZENREROEncounterPayer with the
 ' caller's helpers handed in (the EPM screens) or with ids only (the patient info bar, 009), and the
-' several-encounters dialog as the payer screen opens it. The EPM database object (170) cannot
-' connect here (its start calls Windows), so each job is followed to the point where it first needs
+' several-encounters dialog as the payer screen opens it. The EPM database object (170) is not
+' connected here (its connection waits for the SQL Server stand-in), so each job is followed to the point where it first needs
 ' the database.
 Public Class EncounterPayerTests
 

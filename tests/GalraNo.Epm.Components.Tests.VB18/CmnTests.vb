@@ -8,7 +8,7 @@ Imports GalraNo.Epm.MainApplication.Common
 
 ' The CMN dialogs (205), opened as the encounter payer (139) and the CMN list open them: the shared
 ' helpers of modCommon set by the program, the user signed on through the local database (db/,
-' DSN Interface58UD2). The EPM database object (170) cannot connect here (its start calls Windows),
+' DSN Interface58UD2). The EPM database object (170) is not connected here (it waits for the SQL Server stand-in),
 ' so each job is followed to its first call of that object and the rules before it are tested.
 Public Class CmnTests
 

@@ -4,8 +4,7 @@ Imports GalraNo.Epm.Components.Reports.Sql.Ics
 ' the report object with its helpers, calls one MMRpt* method and reads the definition back
 ' (TransSQL, TransType, ReportColumns, ReportFilterFields, TempTables). Every definition starts
 ' from the database clock (DBGetDateTime) and takes its temp table names from DBGetKey2; both need
-' 170's database start, which stops at advapi32's GetUserName under Mono (DBInitEnvironment). The
-' tests go up to that point.
+' 170's database connection, which waits for the SQL Server stand-in. The tests go up to that point.
 Public Class IcsReportsTests
 
     Private Shared Function NewReports() As NGICSCReports

@@ -7,8 +7,8 @@ Imports GalraNo.Epm.Components.Reports.TempTables
 ' The claim report definitions (029) as the report listings (129) take them for the report
 ' designer (010): the session's practice is set (and, for some reports, the caller's source table
 ' or job practice), an MMRpt method is called, and the temp tables, SQL steps, filters, columns
-' and final select are read back. The database layer (170) is not started here: its start calls
-' kernel32/advapi32, and it reaches the database only over SqlClient. So the database calls these
+' and final select are read back. The database layer (170) is not connected here: it reaches the
+' database only over SqlClient, through the SQL Server stand-in. So the database calls these
 ' setups make (the server time behind each temp-table name, a few look-ups) fail and are logged
 ' silently, and the setups go on with the names built without them, as after any such failure. The statements are SQL Server's
 ' (#temp tables, two-argument isnull, + on strings, UPDATE ... FROM), which the local PostgreSQL

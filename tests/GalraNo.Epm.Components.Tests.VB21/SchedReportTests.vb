@@ -4,8 +4,8 @@ Imports GalraNo.Epm.Components.Reports.Sql.Scheduling
 ' over the session objects, one MMRpt call sets the report up, and the host reads the columns,
 ' filters, temp tables and statements back. Every setup first asks the EPM database object (170)
 ' for the database's date, directly or for a temp-table name (134 GetRptTempTableName ->
-' DBGetKey2); 170's start calls Windows (kernel32 GetWindowsDirectory), so here it has no database
-' and each setup stops at that call. The tests take the reports up to it.
+' DBGetKey2); 170 is not connected here (its connection waits for the SQL Server stand-in), so each
+' setup stops at that call. The tests take the reports up to it.
 Public Class SchedReportTests
 
     Private Shared Function NewReports() As MITAREXSchedRpts

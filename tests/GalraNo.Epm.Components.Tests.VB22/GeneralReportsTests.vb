@@ -10,7 +10,7 @@ Imports GalraNo.Epm.Components.Reports.TempTables
 ' The general report definitions (082) as the report listings (129 modReportListings) use them:
 ' the session objects are handed to MITAREXGeneralRpts, an MMRpt method sets the report up, and
 ' the temp tables, statements, columns and filter fields are read back for the report designer.
-' The EPM database object (170) can't open here (its start calls kernel32), so every database call
+' The EPM database object (170) is not connected here (it waits for the SQL Server stand-in), so every database call
 ' of a setup fails, shows its error and answers "ERROR"; the setups go on with that answer (the
 ' temp-table keys, for example, are made from it) and hand back the whole definition, which the
 ' designer (010, not built) would then run.

@@ -4,8 +4,8 @@ Imports GalraNo.Epm.Components.Reports.Sql.Financial
 
 ' The financial report definitions (243) as the report listings (129) take them for the report
 ' designer (010): InitCom hands over the session objects, an MMRpt method sets the report up, and
-' the statements and columns are read back. The database layer (170) is not started here (its start
-' calls kernel32/advapi32), so its calls fail and are logged silently, and the setups go on as after
+' the statements and columns are read back. The database layer (170) is not connected here (it
+' waits for the SQL Server stand-in), so its calls fail and are logged silently, and the setups go on as after
 ' any such failure.
 Public Class FinancialReportTests
 

@@ -4,8 +4,8 @@ Imports GalraNo.Epm.Components.Reports.Sql.FileMaintenance
 ' the report object with its helpers, calls one MMRpt* method and reads the definition back. The
 ' main query (TransType) is run here as the designer runs it, "<Trans> <Columns> FROM <Table>
 ' <Where> <OrderBy>", against the local database (db/setup.sh, DSN Interface58UD2). Definitions
-' that build temp tables take their names from 170's DBGetKey2, which needs 170's database start
-' (it stops at advapi32's GetUserName under Mono); those are followed to that point.
+' that build temp tables take their names from 170's DBGetKey2, which needs 170's database
+' connection (it waits for the SQL Server stand-in); those are followed to that point.
 Public Class FileMaintReportsTests
 
     Private Const Dsn As String = "DSN=Interface58UD2;UID=testuser;PWD=<password>"

@@ -5,7 +5,7 @@ Imports GalraNo.Epm.Components.Reports.Properties
 ' The report designer (010) as its entry object SydeNia runs a report definition: the definition's
 ' properties and columns are handed over, Go opens the designer form, which checks the definition and
 ' then reads the practice's large-report preferences from the EPM database (170). That database is not
-' opened here (its start calls Windows: kernel32 GetWindowsDirectory), so the preference read gives
+' connected here (it waits for the SQL Server stand-in), so the preference read gives
 ' nothing and the run stops there; the tests take the run up to that read. Silent mode (the report
 ' server's) raises instead of showing messages.
 Public Class ReportDesignerTests

@@ -7,7 +7,7 @@ Imports GalraNo.Epm.Shared
 ' the session objects that 123's modCommon holds, the main window that MITAREXShared.MainForm names
 ' (its status panel shows "Generating Report..."), then a listing's two start rules before the report
 ' is built: the report server check (MMUseReportServer) and the start check (MMStartReport). The EPM
-' database object (170) can't open here (its start calls kernel32), so a database read fails, shows
+' database object (170) is not connected here (it waits for the SQL Server stand-in), so a database read fails, shows
 ' its error and answers "ERROR".
 Public Class ReportListingsTests
 

@@ -27,6 +27,7 @@ Public Class ScannerTests
     Private Shared Function Run(ByVal [call] As Func(Of Short), ByVal onScanner As Action(Of Form), ByVal messages As List(Of String), ByVal windows As List(Of String)) As Short
         eventError = Nothing
         Dim handled As Boolean = False
+        Dim busy As Boolean = False
         Return UiDriver.Run(Function()
                                 AddHandler Application.ThreadException, Sub(s, a) If eventError Is Nothing Then eventError = a.Exception
                                 Dim host As New Form With {.Text = "host"}
@@ -41,9 +42,14 @@ Public Class ScannerTests
                                 If f.Text = "host" Then Exit Sub
                                 If Not windows.Contains(f.Text) Then windows.Add(f.Text)
                                 If f.Text = ScannerForm Then
+                                    ' While onScanner runs (a menu it opened pumps messages), the
+                                    ' form is left to it.
+                                    If busy Then Exit Sub
                                     If Not handled Then
                                         handled = True
+                                        busy = True
                                         onScanner(f)
+                                        busy = False
                                     Else
                                         UiDriver.Find(Of Button)(f, "cmdCancel").PerformClick()
                                     End If
@@ -108,22 +114,56 @@ Public Class ScannerTests
         Assert.StartsWith("No scanner is currently open for scanning", messages(1))
     End Sub
 
-    ' The acquire button's menu is worked out (insurance card mode grants every action) and placed
-    ' under the button through user32's GetWindowRect, which Mono's user32 does not have (error 453):
-    ' the form reports that the action cannot be performed and stays open.
+    ' The menu that is open (163's popup is a context strip; Mono's tool strip manager lists them).
+    Private Shared Function OpenMenu() As ContextMenuStrip
+        Dim field As FieldInfo = GetType(ToolStripManager).GetField("toolstrips", BindingFlags.NonPublic Or BindingFlags.Static)
+        For Each ref As WeakReference In CType(field.GetValue(Nothing), List(Of WeakReference)).ToArray()
+            Dim strip = TryCast(ref.Target, ContextMenuStrip)
+            If strip IsNot Nothing AndAlso strip.Visible Then Return strip
+        Next
+        Return Nothing
+    End Function
+
+    ' The acquire button opens its menu (insurance card mode grants every action): with no device
+    ' behind the imaging licence and no image, every action is listed greyed out. The menu is placed
+    ' at the button's window rectangle from user32's GetWindowRect, which here has no effect and
+    ' leaves it empty, so the menu opens at the screen's corner. Dismissed, it chooses nothing: no
+    ' action runs and the form stays open.
     <Fact>
-    Public Sub TheAcquireMenuStopsAtUser32()
+    Public Sub TheAcquireMenuListsTheActionsGreyedWithoutADevice()
         Dim messages As New List(Of String), windows As New List(Of String)
+        Dim items As New List(Of String)
+        Dim where As Point = New Point(-1, -1)
+        Dim stillOpen As Boolean = False
         Run(Function()
                 Dim oScanner As New MITAREXScanner(New MITAREXMisc(), New NGEPMCDB())
                 oScanner.ScanningMode = ScanningModes.ngModeInsCard
                 Return oScanner.Scan()
             End Function,
-            Sub(f) UiDriver.Find(Of Button)(f, "_cmdStartScan").PerformClick(),
+            Sub(f)
+                Dim poll As New Timer With {.Interval = 50}
+                AddHandler poll.Tick, Sub()
+                                          Dim strip = OpenMenu()
+                                          If strip Is Nothing Then Exit Sub
+                                          poll.Stop()
+                                          where = strip.Location
+                                          For Each item As ToolStripItem In strip.Items
+                                              If Not TypeOf item Is ToolStripSeparator Then items.Add(item.Text & If(item.Enabled, "", " (off)"))
+                                          Next
+                                          strip.Close()
+                                      End Sub
+                poll.Start()
+                UiDriver.Find(Of Button)(f, "_cmdStartScan").PerformClick()
+                poll.Dispose()
+                stillOpen = f.Visible
+                UiDriver.Find(Of Button)(f, "cmdCancel").PerformClick()
+            End Sub,
             messages, windows)
-        Assert.Equal(1, messages.Count)
-        Assert.StartsWith("Unable to perform specified action.", messages(0))
-        Assert.Contains(" 453" & vbCr & "GetWindowRect", messages(0))
+        Assert.Equal(New String() {"&Acquire... (off)", "Cap&ture... (off)", "C&rop... (off)", "&Black Out... (off)", "&Delete (off)", "&Copy (off)",
+                                   "&Paste (off)", "AutoCapture Mode (off)", "A&utoScan Mode (off)", "&Show Camera/Scanner Interface (off)", "Pr&int... (off)"}, items.ToArray())
+        Assert.Equal(Point.Empty, where)
+        Assert.True(stillOpen)
+        Assert.Empty(messages)
     End Sub
 
     ' The patient picture scan opens the form; its load asks the security object for the scanner
@@ -161,13 +201,14 @@ Public Class ScannerTests
         Assert.Equal(0S, result)
     End Sub
 
-    ' The webcam's driver list is read from avicap32.dll's capGetDriverDescriptionA, which Mono
-    ' does not have.
+    ' The webcam's driver list (read by the capture form) asks avicap32.dll for each driver in turn:
+    ' no capture driver is installed here, so the list is empty.
     <Fact>
-    Public Sub TheWebcamDriverListStopsAtAvicap32()
-        Dim ex = Record.Exception(Sub() Call New NGEPMWebCam().Go())
-        Assert.IsType(Of DllNotFoundException)(ex)
-        Assert.Contains("avicap32", ex.Message)
+    Public Sub TheWebcamListsNoCaptureDriver()
+        Dim oCamera As New NGEPMWebCam()
+        oCamera.Go()
+        Assert.Equal(0, oCamera.Devices.Count)
+        Assert.Equal(0, oCamera.DeviceVersions.Count)
     End Sub
 
     ' Removing a patient picture with no person deletes nothing and reports success; the database

@@ -2,7 +2,8 @@ Imports GalraNo.Epm.Components.Outlook
 Imports OL = Microsoft.Office.Interop.Outlook
 
 ' The Outlook export (230) reads resources and appointments through the EPM database object (part
-' 170), whose start paths call Windows first and fail here, so no appointment row reaches the export.
+' 170), which is not connected here (its connection waits for the SQL Server stand-in), so no
+' appointment row reaches the export.
 ' The test takes the dialog's path: open, report the database failure, Load Data, exit.
 Public Class OutlookTests
 

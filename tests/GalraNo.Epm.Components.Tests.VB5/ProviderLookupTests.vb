@@ -1,9 +1,8 @@
 Imports GalraNo.Shared.ProviderLookup
 
 ' The provider lookup (120) reads its lists and the providers through the EPM database object
-' (part 170), whose start calls Windows first (DBInitDSN reads NGConfig.INI from the folder kernel32's
-' GetWindowsDirectory names); here that call fails, so the object is never opened and each of the
-' lookup's database calls ends in its error handler. The tests take the lookup's paths up to those
+' (part 170), which is not connected here (its connection waits for the SQL Server stand-in), so
+' each of the lookup's database calls ends in its error handler. The tests take the lookup's paths up to those
 ' calls.
 Public Class ProviderLookupTests
 

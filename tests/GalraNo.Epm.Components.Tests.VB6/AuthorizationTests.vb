@@ -1,7 +1,7 @@
 Imports GalraNo.Epm.Components.Insurance.AuthMaint
 
-' The authorisation screens (180) read and write through the EPM database object (part 170), whose
-' start paths call Windows first, so here no row is read or saved: the maintenance dialog opens after
+' The authorisation screens (180) read and write through the EPM database object (part 170), which
+' is not connected here (its connection waits for the SQL Server stand-in), so no row is read or saved: the maintenance dialog opens after
 ' reporting the failed load, and the tests take its paths up to the database.
 Public Class AuthorizationTests
 

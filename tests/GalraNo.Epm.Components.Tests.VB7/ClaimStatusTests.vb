@@ -2,8 +2,8 @@ Imports GalraNo.Epm.Components.Claims.X12Converter
 
 ' The 277 claim-status jobs: the X12 converter (028) and the import dialog (227). Code descriptions
 ' and every row the import writes go through the EPM database object (part 170), whose code-table
-' cache and connection are filled only once a DSN is opened; that start calls Windows first and
-' fails here, so the lookups and inserts stop there (the dialog reports each failure) and the tests
+' cache and connection are filled only once a DSN is opened; the connection waits for the SQL
+' Server stand-in, so the lookups and inserts stop there (the dialog reports each failure) and the tests
 ' check what the conversion and the import give without them.
 Public Class ClaimStatusTests
 

@@ -3,7 +3,7 @@ Imports GalraNo.Epm.Components.Printer
 ' Printer preferences for a document (148's MITAREXPrinter): SetupPrinterForDocument applies the
 ' stored preference that fits the document from the preferences XML that GetPrintingPreferences
 ' builds from printer_preference_detail and the printer keeps in XmlPrefs. Here no printer is
-' installed and the EPM database object opens only through Windows calls, so the preferences are
+' installed and the EPM database object is not connected (it waits for the SQL Server stand-in), so the preferences are
 ' handed over as that XML (children in GetPrintingPreferences' order) and the choice is read back
 ' from the printer's document id, specific document id and printer name.
 Public Class PrinterTests

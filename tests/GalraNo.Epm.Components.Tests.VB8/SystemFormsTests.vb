@@ -72,17 +72,19 @@ Public Class SystemFormsTests
     End Sub
 
     ' A maintenance screen that lists rows (significant events administration, ModeSigEventsMaint) as
-    ' a host opens it: the session's database object is started first (DBInitDSN, which stops at 170's
-    ' kernel32/advapi32 calls), then the screen is opened with it. Its list fill (LoadTable's
-    ' DBLoadArray on sig_events_admin) finds the database object unstarted (error 91 in the database
-    ' layer): the screen's error message is the first window and the list stays empty.
+    ' a host opens it: the session's database object is started first (DBInitDSN, which gets past
+    ' 170's kernel32/advapi32 calls and stops at its connection, waiting for the SQL Server
+    ' stand-in), then the screen is opened with it. Its list fill (LoadTable's DBLoadArray on
+    ' sig_events_admin) finds no connection (error 91 in the database layer): the database layer's
+    ' error messages come first, then the screen with its list empty.
     <Fact>
-    Public Sub SigEventsListFillStopsAtTheUnstartedDatabase()
+    Public Sub SigEventsListFillStopsAtTheUnconnectedDatabase()
+        Dim oMisc As New GalraNo.Epm.Components.Misc.MITAREXMisc()
         Dim oODBC As New GalraNo.Epm.Components.Odbc.NGEPMCDB()
-        Dim started = Record.Exception(Function() oODBC.DBInitDSN("Interface58UD2"))
-        Assert.True(TypeOf started Is DllNotFoundException OrElse TypeOf started Is EntryPointNotFoundException, If(started Is Nothing, "no failure", started.ToString()))
+        oODBC.MMMisc = oMisc
+        Assert.Equal(0S, oODBC.DBInitDSN("Interface58UD2"))
 
-        Dim oForms As New MITAREXSystemForms(New GalraNo.Epm.Components.Misc.MITAREXMisc(), oODBC, Nothing, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(), Nothing, Nothing)
+        Dim oForms As New MITAREXSystemForms(oMisc, oODBC, Nothing, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(), Nothing, Nothing)
         oForms.DisplayForm = oForms.ModeSigEventsMaint
         oForms.Mode = SystemFormsSigEventMode.ngSysFormSystemLevelOnly
         Dim shown As New List(Of String)
@@ -101,8 +103,33 @@ Public Class SystemFormsTests
                              form.Close()
                          End If
                      End Sub)
-        Assert.Equal(New String() {"MessageBoxForm", "frmAMSigEvents"}, shown.ToArray())
+        Assert.Equal("frmAMSigEvents", shown.Last())
+        Assert.NotEmpty(shown.Take(shown.Count - 1))
+        Assert.All(shown.Take(shown.Count - 1), Sub(name) Assert.Equal("MessageBoxForm", name))
         Assert.Equal(0, rows)
+    End Sub
+
+    ' The About dialog's System Info link starts the system information program whose path the
+    ' registry holds (HKEY_LOCAL_MACHINE, the MSInfo keys) through advapi32: the key is not there,
+    ' so the dialog says the program is unavailable. (The dialog itself opens only with the database:
+    ' its load reads the user, the product and the versions through 170, so the link is followed on
+    ' the dialog before it is shown.)
+    <Fact>
+    Public Sub SystemInfoLinkFindsNoProgramInTheRegistry()
+        Dim messages As New List(Of String)
+        UiDriver.Run(Function()
+                         Dim t As Type = GetType(MITAREXSystemForms).Assembly.GetType("GalraNo.Epm.Components.SystemForms.frmAbout")
+                         Using oAbout = CType(Activator.CreateInstance(t, New GalraNo.Epm.Components.Misc.MITAREXMisc(), New GalraNo.Epm.Components.Odbc.NGEPMCDB(),
+                                                                       New GalraNo.Epm.Components.Security.MITAREXSecurity(), New GalraNo.Epm.Components.Playbook.MITAREXPlayBook()), Form)
+                             t.GetMethod("StartSysInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oAbout, Nothing)
+                         End Using
+                         Return True
+                     End Function,
+                     Sub(form)
+                         messages.Add(CStr(form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)))
+                         form.Close()
+                     End Sub)
+        Assert.Equal(New String() {"System Information Is Unavailable At This Time."}, messages.ToArray())
     End Sub
 
 End Class

@@ -4,7 +4,7 @@ Imports GalraNo.Epm.Components.Odbc
 
 ' Real-time eligibility (033): the server object builds a 270 from a patient and payer and hands it
 ' to the RT client (104). Before it builds the request it stores the request's tracking row through
-' the EPM database object (170), whose start paths call Windows first and fail here: the job stops
+' the EPM database object (170), which is not connected here (it waits for the SQL Server stand-in): the job stops
 ' at that row, reports it once, and nothing reaches the RT client.
 Public Class InsuranceRtsTests
 

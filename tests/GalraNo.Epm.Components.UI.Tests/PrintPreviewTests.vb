@@ -1,28 +1,53 @@
 Imports System.Drawing.Printing
 Imports GalraNo.Epm.Components.UI
 
-' The print preview control (NGPrintPreviewControl, which MITAREXPrintControl here and 148's print control hold)
-' cannot be made under Mono: its constructor calls user32 SetWindowLongA, which Mono does not have, so neither
-' print control can be built. The test takes the step of showing a document that runs without the control: the
-' preview draws a page by handing the page image's graphics to the document's DoPrintPage, which raises the
-' document's own PrintPage for the handler that fills the page (the print control's OnStartPage).
+' The print preview control (NGPrintPreviewControl) as the print controls hold it: two panels deep, showing an
+' NGPrintDocument. Its constructor reads and sets its window style through user32's GetWindowLongA/SetWindowLongA,
+' which change nothing here (no style read, none set), so its scroll bars stay as the control makes them. The page
+' is laid out from the printer's page settings: Mono asks CUPS for them, so the test talks to the local printer
+' that tests/GalraNo.Epm.Components.UI.Tests/printer-setup.sh starts (CUPS on 127.0.0.1:6310).
 Public Class PrintPreviewTests
 
+    ' The preview draws the page by handing its page image's graphics to the document's PrintPage
+    ' handlers: the page shows white on the gray background, with what the handler drew (here the
+    ' page's margin area in black) in its middle.
     <Fact>
-    Public Sub DocumentsPageIsDrawnOntoThePreviewsPageImage()
+    Public Sub PreviewShowsTheDocumentsPage()
+        Environment.SetEnvironmentVariable("CUPS_SERVER", "127.0.0.1:6310")
+        Assert.True(PrinterSettings.InstalledPrinters.Count > 0, "No printer: run tests/GalraNo.Epm.Components.UI.Tests/printer-setup.sh")
+        Dim pages As Integer = 0
         Dim doc As New NGPrintDocument()
-        AddHandler doc.PrintPage, Sub(s, e) e.Graphics.FillRectangle(Brushes.Black, 10, 10, 20, 20)
+        AddHandler doc.PrintPage, Sub(s, e)
+                                      pages += 1
+                                      e.Graphics.FillRectangle(Brushes.Black, e.MarginBounds)
+                                  End Sub
+        Using frm As New Form With {.Width = 800, .Height = 600}
+            Dim pnlScrollParent As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True}
+            Dim pnlScroll As New Panel With {.AutoScroll = True, .Size = New Size(643, 490)}
+            Dim pprev As New NGPrintPreviewControl With {.Dock = DockStyle.Fill}
+            pnlScroll.Controls.Add(pprev)
+            pnlScrollParent.Controls.Add(pnlScroll)
+            frm.Controls.Add(pnlScrollParent)
+            pprev.Document = doc
+            frm.Show()
+            Dim waited = Diagnostics.Stopwatch.StartNew()
+            While pages = 0 AndAlso waited.ElapsedMilliseconds < 10000
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            End While
 
-        Using bmPage As New Bitmap(100, 100)
-            Using g As Graphics = Graphics.FromImage(bmPage)
-                g.FillRectangle(Brushes.White, 0, 0, 100, 100)
-                Dim rectPage As New Rectangle(0, 0, 100, 100)
-                doc.DoPrintPage(doc, New PrintPageEventArgs(g, rectPage, rectPage, doc.DefaultPageSettings))
+            Using bm As New Bitmap(pprev.Width, pprev.Height)
+                pprev.DrawToBitmap(bm, New Rectangle(0, 0, pprev.Width, pprev.Height))
+                Dim y = pprev.Height \ 2
+                Dim row = Enumerable.Range(0, pprev.Width).Select(Function(x) bm.GetPixel(x, y).ToArgb()).ToList()
+                Dim gray = Color.Gray.ToArgb()
+                Dim iPage = row.FindIndex(Function(c) c <> gray)
+                Assert.Equal(gray, row(0))
+                Assert.Equal(Color.White.ToArgb(), row(iPage))
+                Assert.Equal(Color.Black.ToArgb(), row(pprev.Width \ 2))
             End Using
-
-            Assert.Equal(Color.Black.ToArgb(), bmPage.GetPixel(15, 15).ToArgb())
-            Assert.Equal(Color.White.ToArgb(), bmPage.GetPixel(50, 50).ToArgb())
         End Using
+        Assert.True(pages > 0)
     End Sub
 
 End Class

@@ -1,19 +1,17 @@
 Imports GalraNo.Epm.Components.Tasks.Action
 
-' The task actions reach the database only through the EPM database object (part 170), whose every
-' start path calls Windows first: DBInitDSN and DBInitEnvironment read NGConfig.INI from the folder
-' kernel32's GetWindowsDirectory names (ReadIniSettings), and ask advapi32's GetUserName for the user.
-' Here those calls fail, so no task reaches the database; the tests below take the path up to that call
-' and the rules that run without it.
+' The task actions reach the database only through the EPM database object (part 170), whose start
+' paths read NGConfig.INI from the folder kernel32's GetWindowsDirectory names (ReadIniSettings), ask
+' advapi32's GetUserName for the user and then connect. The connection waits for the SQL Server
+' stand-in, so no task reaches the database; the tests below take the path up to the connection and
+' the rules that run without it.
 Public Class TaskActionTests
 
-    ' Started with a DSN, the task actions open the database through 170's DBInitDSN, which stops at
-    ' the Windows directory call; InitODBC's handler takes that failure, so the start ends quietly.
+    ' Started with a DSN, the task actions open the database through 170's DBInitDSN, which gets past
+    ' the Windows calls and stops at the connection; InitODBC leaves on that status, and in its silent
+    ' mode the start ends quietly with no database client.
     <Fact>
-    Public Sub StartWithADsnStopsAtTheWindowsCall()
-        Dim ex = Record.Exception(Function() New GalraNo.Epm.Components.Odbc.NGEPMCDB().DBInitDSN("Interface58UD2"))
-        Assert.True(TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException, If(ex Is Nothing, "no failure", ex.ToString()))
-
+    Public Sub StartWithADsnStopsAtTheConnection()
         Dim messages As New List(Of String)
         Dim oAction As New MITAREXTaskAction()
         oAction.PracticeID = "0211"
@@ -30,6 +28,8 @@ Public Class TaskActionTests
 
         Assert.Empty(messages)
         Assert.Equal(String.Empty, oAction.TaskID)
+        Dim oODBC = CType(GetType(MITAREXTaskAction).Assembly.GetType("GalraNo.Epm.Components.Tasks.Action.modPass").GetField("gcODBC", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), GalraNo.Epm.Components.Odbc.NGEPMCDB)
+        Assert.Null(oODBC.GetDataBaseClient)
     End Sub
 
     ' Every parameter format that has a stored code maps to it and back; an unknown code gives the

@@ -14,9 +14,10 @@ Imports HieGatewayPatientService
 ' The external MPI lookup (005) reads its settings through the EPM database object (part 170): whether the
 ' practice uses an external MPI, its external system, its trust level and the gateway's discovery address
 ' (sys_info.hie_gateway_discovery_svc_url). That object is started by the EPM session (DBInitEnvironment), which
-' calls Windows first (ReadIniSettings through kernel32, advapi32's GetUserName), so here it never holds a
-' connection. The tests set the trust level through the lookup's own property and put the discovery address where
-' GetExternalSystemID would have left it, then take the lookup's gateway path against the gateway stand-in.
+' reads its INI through kernel32 and the login through advapi32's GetUserName and then connects; the connection
+' waits for the SQL Server stand-in, so here it never holds one. The tests set the trust level through the
+' lookup's own property and put the discovery address where GetExternalSystemID would have left it, then take the
+' lookup's gateway path against the gateway stand-in.
 Public Class ExternalMpiTests
     Implements IDisposable
 
@@ -68,15 +69,14 @@ Public Class ExternalMpiTests
     End Function
 
     ' Go turns the lookup on from the practice's preferences, read through the database object. The session starts
-    ' that object before handing it over; here its start stops at advapi32's GetUserName (even with a connection
-    ' string, which skips the INI file), so Go reads nothing and the lookup stays in GalraNo-only mode.
+    ' that object before handing it over; its start gets past the Windows calls and stops at the connection (a
+    ' status of 0, no database client), so Go reads nothing and the lookup stays in GalraNo-only mode.
     <Fact>
-    Public Sub Go_StaysOffWhileTheSessionStartStopsAtTheWindowsCall()
+    Public Sub Go_StaysOffWhileTheSessionStartStopsAtTheConnection()
         Dim oEMPI As NGCEMPI = NewLookup(Nothing, Nothing)
-        Dim oODBC As New NGEPMCDB
-        oODBC.DBConnectionString = "DSN=Interface58UD2"
-        Dim ex = Record.Exception(Function() oODBC.DBInitEnvironment())
-        Assert.True(TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException, If(ex Is Nothing, "no failure", ex.ToString()))
+        Dim oODBC = CType(GetType(NGCEMPI).GetField("mcODBC", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oEMPI), NGEPMCDB)
+        Assert.Equal(0S, oODBC.DBInitEnvironment())
+        Assert.Null(oODBC.GetDataBaseClient)
 
         oEMPI.Go()
 
