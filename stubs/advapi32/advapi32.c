@@ -22,7 +22,8 @@ int GetUserNameA(char *buf, uint32_t *n)
     return 1;
 }
 
-int32_t RegOpenKeyExA(intptr_t key, const char *sub, uint32_t opts, uint32_t sam, intptr_t *result)
+/* The callers keep the key handle in a 32-bit Integer. */
+int32_t RegOpenKeyExA(intptr_t key, const char *sub, uint32_t opts, uint32_t sam, int32_t *result)
 {
     (void)key; (void)sub; (void)opts; (void)sam;
     if (result) *result = 0;
