@@ -1,132 +1,135 @@
 using System.Runtime.Serialization;
+using GalraNo.Contract.Audit.Common.Data;
 
 namespace GalraNo.Contract.Audit.Reporting
 {
-    // No caller in the repo reads a member of these; they carry none until one does.
-
-    /// <summary>The rows of an audit report.</summary>
+    /// <summary>The rows of an audit report: the events found, oldest first (without their data trails).</summary>
     [DataContract(Namespace = "http://www.galrano.com")]
     public class AuditReportResult
     {
+        [DataMember]
+        public AuditEvent[] Events { get; set; }
     }
 
+    // The detail of one audit event, as each Get...Detail gives it: the stored event with its data trail.
+
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class SystemDetail
+    public class SystemDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class ApplicationAccessDetail
+    public class ApplicationAccessDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class SecurityDetail
+    public class SecurityDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class ChartDetail
+    public class ChartDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class AccountDetail
+    public class AccountDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class EncounterDetail
+    public class EncounterDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class PersonDetail
+    public class PersonDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class IcsDetail
+    public class IcsDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class AllergyDetail
+    public class AllergyDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class ProcedureDetail
+    public class ProcedureDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class DiagnosisDetail
+    public class DiagnosisDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class MedicationDetail
+    public class MedicationDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class TemplateDetail
+    public class TemplateDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class PatientDocumentDetail
+    public class PatientDocumentDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class PatientImageDetail
+    public class PatientImageDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class PatientGraphDetail
+    public class PatientGraphDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class InterfaceHoldingTankDetail
+    public class InterfaceHoldingTankDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class PaqDetail
+    public class PaqDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class PatientEducationDetail
+    public class PatientEducationDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class OrderDetail
+    public class OrderDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class ReferralDetail
+    public class ReferralDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class RosettaDetail
+    public class RosettaDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class InteroperabilityDetail
+    public class InteroperabilityDetail : AuditEvent
     {
     }
 
     [DataContract(Namespace = "http://www.galrano.com")]
-    public class ProblemDetail
+    public class ProblemDetail : AuditEvent
     {
     }
 }

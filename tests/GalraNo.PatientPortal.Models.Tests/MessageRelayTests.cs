@@ -1,35 +1,65 @@
 using System;
+using System.IO;
 using System.Net.Sockets;
+using System.Runtime.Remoting.Channels;
+using System.Runtime.Remoting.Channels.Tcp;
 using System.Threading;
+using GalraNo.GaldaRel.Contracts;
 using GalraNo.GaldaRel.MsgRelay;
 using GalraNo.GaldaRel.Remoting;
 using Xunit;
 
 namespace GalraNo.PatientPortal.Models.Tests
 {
-    // The message relay (236): its host server publishes the framework's RemoteHost on the TCP remoting
-    // channel that the configuration names (this assembly's App.config: port 9265), and a client on
-    // 127.0.0.1 calls it.
+    // The message relay (236) as its service runs it: its host server, in an application domain of its own
+    // with the relay's own configuration (GalraNo.GaldaRel.MsgRelay.exe.config: port 9264), publishes the
+    // framework's RemoteHost (095); a client on 127.0.0.1 keeps the services' configuration with it and
+    // publishes two messages.
     public class MessageRelayTests
     {
-        [Fact]
-        public void RelayAnswersARemotingCallOnTheConfiguredPort()
+        public class Relay : MarshalByRefObject
         {
-            var server = new RemoteHostServer();
-            server.Start();
-            var host = (RemoteHost)Activator.GetObject(typeof(RemoteHost), "tcp://127.0.0.1:9265/GalraNoMsgRelay");
+            private RemoteHostServer m_Server;
+
+            public void Start()
+            {
+                m_Server = new RemoteHostServer();
+                m_Server.Start();
+            }
+
+            public void Stop()
+            {
+                m_Server.Stop();
+            }
+        }
+
+        [Fact]
+        public void RelayKeepsTheConfigurationAndGivesBackTheLastOfTwoMessages()
+        {
+            string bin = AppDomain.CurrentDomain.BaseDirectory;
+            AppDomain domain = AppDomain.CreateDomain("relay", null,
+                new AppDomainSetup { ApplicationBase = bin, ConfigurationFile = Path.Combine(bin, "GalraNo.GaldaRel.MsgRelay.exe.config") });
+            var relay = (Relay)domain.CreateInstanceAndUnwrap(typeof(Relay).Assembly.FullName, typeof(Relay).FullName);
+            if (ChannelServices.GetChannel("tcp") == null)
+                ChannelServices.RegisterChannel(new TcpClientChannel(), false);
+            relay.Start();
             try
             {
-                WaitForPort(9265);
-                Assert.True(host.RefreshConnection());
+                WaitForPort(9264);
+                var host = (RemoteHost)Activator.GetObject(typeof(RemoteHost), "tcp://127.0.0.1:9264/GalraNoMsgRelay");
+
+                host.ConfigurationXML = "<GaldaRelServices />";
+                Assert.Equal("<GaldaRelServices />", host.ConfigurationXML);
+
+                host.PublishMessage(new RemotingMessageBase("first", "test", "Test", "", enumRemotingMessageType.MsgGeneral));
+                host.PublishMessage(new RemotingMessageBase("second", "test", "Test", "", enumRemotingMessageType.MsgGeneral));
+                Assert.Equal("second", host.LastMessage().Message);
             }
             finally
             {
-                server.Stop();
+                relay.Stop();
+                File.Delete(Path.Combine(bin, "GaldaRelServices.dat"));
             }
-
-            // Once the relay stops, the call has no channel to answer it.
-            Assert.ThrowsAny<Exception>(() => host.RefreshConnection());
         }
 
         static void WaitForPort(int port)

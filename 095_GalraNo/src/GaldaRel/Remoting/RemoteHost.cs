@@ -269,6 +269,8 @@ namespace GalraNo.GaldaRel.Remoting
                 Logger.Trace(string.Format("PublishMessage -- {0} {1} {2} {3} ", msg.SourceID, msg.SourceName, msg.MessageType.ToString(), msg.Message));
                 lock (m_LockMutex)
                 {
+                    m_LastMessage = msg;
+
                     //make sure to queue it up for the consumer thread
                     m_Producer.QueueMessage(msg);
 
