@@ -8,6 +8,9 @@ dotnet build Enterprise.sln -c Release -m -nologo -v minimal -clp:ErrorsOnly || 
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="${packages%/}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 rm -rf TestResults && mkdir -p TestResults
+# The SQL Server stand-in (stubs/SqlServer) for the EPM database (DSN NGProd), unless one is running.
+sqlserver=""
+(exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null || { mono stubs/SqlServer/bin/Release/net48/SqlServer.exe 1433 > TestResults/SqlServer.log 2>&1 & sqlserver=$!; sleep 1; }
 status=0
 # Each test assembly gets a screen of its own (the WinForms tests need one).
 xr=""; command -v xvfb-run >/dev/null && xr="xvfb-run -a"
@@ -42,4 +45,5 @@ for x in glob.glob("TestResults/*.xml"):
         p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
 print(f"{p} passed, {f} failed")
 PY
+[ -n "$sqlserver" ] && kill $sqlserver
 exit $status

@@ -56,14 +56,7 @@ namespace GalraNo.Data
         }
 
         public DatabaseClient(InstanceMgr instance, string dsn, string user, string password)
-            : this(instance, Register(instance, new Settings
-            {
-                Driver = DatabaseDriver.Odbc,
-                Dsn = dsn,
-                User = user,
-                Password = password,
-                ConnectionString = ProviderFactory.DsnConnectionString(dsn, user, password)
-            }))
+            : this(instance, Register(instance, ForDsn(dsn, user, password)))
         {
         }
 
@@ -127,16 +120,23 @@ namespace GalraNo.Data
                     return FromConnectionString(driver, cs.ConnectionString);
                 }
                 if (nameMayBeDsn)
-                {
-                    return new Settings
-                    {
-                        Driver = DatabaseDriver.Odbc,
-                        Dsn = name,
-                        ConnectionString = ProviderFactory.DsnConnectionString(name, null, null)
-                    };
-                }
+                    return ForDsn(name, null, null);
             }
             throw new SmartDBException("No database is set up for instance '" + name + "'.");
+        }
+
+        /// <summary>A DSN's settings: SqlClient where odbc.ini gives it a SQL Server driver, else ODBC.</summary>
+        private static Settings ForDsn(string dsn, string user, string password)
+        {
+            string sql = OdbcIni.SqlServerConnectionString(dsn, user, password);
+            return new Settings
+            {
+                Driver = sql == null ? DatabaseDriver.Odbc : DatabaseDriver.SqlServer,
+                Dsn = dsn,
+                User = user,
+                Password = password,
+                ConnectionString = sql ?? ProviderFactory.DsnConnectionString(dsn, user, password)
+            };
         }
 
         private static Settings FromConnectionString(DatabaseDriver driver, string connectionString)

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Text;
-using System.Text.RegularExpressions;
 
 namespace GalraNo.Data
 {
@@ -24,27 +23,10 @@ namespace GalraNo.Data
             return true;
         }
 
-        private static readonly Regex s_NoLock = new Regex(@"\s+WITH\s*\(\s*NOLOCK\s*\)", RegexOptions.IgnoreCase);
-        private static readonly Regex s_Top = new Regex(@"^(\s*SELECT\s+(DISTINCT\s+)?)TOP\s+(\d+)\s+", RegexOptions.IgnoreCase);
-        private static readonly Regex s_Execute = new Regex(@"^\s*EXEC(UTE)?\s+([\w.]+)\s*(.*?)\s*;?\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
-
-        /// <summary>
-        /// SQL Server statement text as PostgreSQL takes it: a table hint WITH(NOLOCK) is dropped (reads there
-        /// never block), "EXECUTE proc args" calls the function of that name: "SELECT * FROM proc(args)", and a
-        /// statement that starts "SELECT TOP n" ends with "LIMIT n" instead.
-        /// </summary>
+        /// <summary>SQL Server statement text as PostgreSQL takes it: the SQL Server stand-in's translation.</summary>
         public static string ForPostgreSql(string text)
         {
-            if (string.IsNullOrEmpty(text))
-                return text;
-            text = s_NoLock.Replace(text, string.Empty);
-            Match top = s_Top.Match(text);
-            if (top.Success)
-                text = top.Groups[1].Value + text.Substring(top.Length).TrimEnd().TrimEnd(';') + " LIMIT " + top.Groups[3].Value;
-            Match m = s_Execute.Match(text);
-            if (m.Success)
-                text = "SELECT * FROM " + m.Groups[2].Value + "(" + m.Groups[3].Value + ")";
-            return text;
+            return SqlServer.TSql.ToPostgreSql(text);
         }
 
         /// <summary>

@@ -113,9 +113,11 @@ Public NotInheritable Class IniHelper
         Return Path.Combine(WindowsDirectory(), sFileName)
     End Function
 
-    ''' <summary>%windir%, else the system's Windows folder, else (where there is none) the program's folder.</summary>
+    ''' <summary>%windir% (Windows' names of settings have no case: WINDIR or windir here), else the system's Windows
+    ''' folder, else (where there is none) the program's folder.</summary>
     Private Shared Function WindowsDirectory() As String
-        Dim sDir As String = Environment.GetEnvironmentVariable("windir")
+        Dim sDir As String = Environment.GetEnvironmentVariable("WINDIR")
+        If String.IsNullOrEmpty(sDir) Then sDir = Environment.GetEnvironmentVariable("windir")
         If String.IsNullOrEmpty(sDir) Then sDir = Environment.GetFolderPath(Environment.SpecialFolder.Windows)
         If String.IsNullOrEmpty(sDir) Then sDir = AppDomain.CurrentDomain.BaseDirectory
         Return sDir

@@ -12,6 +12,7 @@ need=""
 command -v pg_ctlcluster >/dev/null 2>&1 || need="$need postgresql"
 command -v odbcinst >/dev/null 2>&1 || need="$need unixodbc"
 [ -e /usr/lib/x86_64-linux-gnu/odbc/psqlodbcw.so ] || ls /usr/lib/*/odbc/psqlodbcw.so >/dev/null 2>&1 || need="$need odbc-postgresql"
+ls /usr/lib/*/odbc/libtdsodbc.so >/dev/null 2>&1 || need="$need tdsodbc"
 if [ -n "$need" ]; then
     apt-get update -qq
     DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need
@@ -50,6 +51,37 @@ UseServerSidePrepare=1
 INI
 odbcinst -i -s -l -r < "$tmp" >/dev/null
 rm -f "$tmp"
+
+# The EPM database (170 speaks SqlClient): DSN NGProd on FreeTDS's driver, at the SQL Server stand-in
+# (stubs/SqlServer on 127.0.0.1:1433, which runs what it is sent on this database). GalraNo.Data opens a DSN
+# whose driver is a SQL Server one through SqlClient at its server, port and database.
+odbcinst -q -d -n FreeTDS >/dev/null 2>&1 || printf '[FreeTDS]\nDescription=TDS driver (Sybase/MS SQL)\nDriver=libtdsodbc.so\n' | odbcinst -i -d -r >/dev/null
+tmp=$(mktemp)
+cat > "$tmp" <<INI
+[NGProd]
+Description=GalraNo EPM database (SQL Server stand-in)
+Driver=FreeTDS
+Server=127.0.0.1
+Port=1433
+Database=$DB
+TDS_Version=7.4
+INI
+odbcinst -i -s -l -r < "$tmp" >/dev/null
+rm -f "$tmp"
+
+# The EPM INI file that 170 reads from the Windows directory (the WINDIR setting of the EPM start command):
+# [Data Sources] Source1 names the DSN, whose section holds the login.
+WINDOWS_DIR=/var/lib/galrano/windows
+mkdir -p "$WINDOWS_DIR"
+[ -e "$WINDOWS_DIR/NGConfig.INI" ] || cat > "$WINDOWS_DIR/NGConfig.INI" <<INI
+[Data Sources]
+Source1=NGProd
+[NGProd]
+UID=$DBUSER
+PWD=$DBPASS
+INI
+# 110's significant-event log names the file in lower case.
+ln -sf NGConfig.INI "$WINDOWS_DIR/ngconfig.ini"
 
 # Schema files, in name order, as the database owner.
 for f in "$HERE"/*.sql; do

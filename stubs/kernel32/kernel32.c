@@ -22,10 +22,12 @@
 
 /* ---- paths ---------------------------------------------------------------------------------------------- */
 
-/* The Windows directory: the folder that the WINDIR setting names; C:\Windows where none is set. */
+/* The Windows directory: the folder that the WINDIR setting names (windir: Windows' setting names have no case);
+ * C:\Windows where none is set. */
 static const char *windows_dir(void)
 {
     const char *w = getenv("WINDIR");
+    if (!w || !*w) w = getenv("windir");
     return (w && *w) ? w : "C:\\Windows";
 }
 

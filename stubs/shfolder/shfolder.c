@@ -16,6 +16,7 @@ int SHGetFolderPathA(intptr_t owner, int folder, intptr_t token, unsigned flags,
     if ((folder & 0xFF) != CSIDL_WINDOWS)
         return E_INVALIDARG;
     const char *w = getenv("WINDIR");
+    if (!w || !*w) w = getenv("windir");
     snprintf(path, 260, "%s", (w && *w) ? w : "C:\\Windows");
     return S_OK;
 }

@@ -130,5 +130,42 @@ namespace GalraNo.Data.Tests
             var readOnly = new SmartDataTable("SELECT * FROM user_pref", db, Concurrency.ReadOnly);
             Assert.Throws<SmartDBException>(() => readOnly.Update());
         }
+
+        // SQL Server's T-SQL on the PostgreSQL DSN: TOP, [names], a table hint, a quoted column alias and + on
+        // strings, through the SQL Server stand-in's translation.
+        [Fact]
+        public void TSqlRunsOnThePostgreSqlDsn()
+        {
+            Insert(1, "B", "b");
+            Insert(1, "A", "a");
+            using (var reader = new SmartDataReader("SELECT TOP 1 [item_name] + ':' + item_value AS 'Shown' FROM user_pref WITH (NOLOCK) WHERE enterprise_id = @e ORDER BY item_name",
+                db, new SmartParam("@e", Enterprise)))
+            {
+                Assert.True(reader.Read());
+                Assert.Equal("A:a", reader["Shown"].GetString());
+                Assert.False(reader.Read());
+            }
+        }
+
+        // A DSN whose driver is a SQL Server one (here FreeTDS's, at the port where PostgreSQL, which speaks no TDS,
+        // answers) is opened through SqlClient at the server and port that odbc.ini gives it.
+        [Fact]
+        public void SqlServerDsnOpensThroughSqlClient()
+        {
+            string ini = System.IO.Path.GetTempFileName();
+            string before = Environment.GetEnvironmentVariable("ODBCINI");
+            try
+            {
+                System.IO.File.WriteAllText(ini, "[T34Sql]\nDriver=FreeTDS\nServer=127.0.0.1\nPort=5432\nDatabase=interface58ud2\n");
+                Environment.SetEnvironmentVariable("ODBCINI", ini);
+                var ex = Assert.Throws<SmartDBException>(() => new DatabaseClient(new InstanceMgr("T34"), "T34Sql", User, Password));
+                Assert.IsType<System.Data.SqlClient.SqlException>(ex.InnerException);
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("ODBCINI", before);
+                System.IO.File.Delete(ini);
+            }
+        }
     }
 }
