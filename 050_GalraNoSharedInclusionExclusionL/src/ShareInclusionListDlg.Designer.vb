@@ -28,6 +28,7 @@ Partial Class ShareInclusionListDlg
         Me.lstUsers = New System.Windows.Forms.ListBox()
         Me.imlImageList = New System.Windows.Forms.ImageList(Me.components)
         Me.btnClose = New System.Windows.Forms.Button()
+        CType(Me.tabMainTab, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabMainTab.SuspendLayout()
         Me.tpgUsers.SuspendLayout()
         Me.SuspendLayout()
@@ -112,6 +113,7 @@ Partial Class ShareInclusionListDlg
         Me.Name = "ShareInclusionListDlg"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Share Inclusion List"
+        CType(Me.tabMainTab, System.ComponentModel.ISupportInitialize).EndInit()
         Me.tabMainTab.ResumeLayout(False)
         Me.tpgUsers.ResumeLayout(False)
         Me.ResumeLayout(False)

@@ -10,8 +10,8 @@ Partial Public Class MITAREXPrintControl
 
 #Region "Private Constants"
 
-    Private HUNDREDTH_TO_PIXEL As Single
-    Private PIXEL_TO_HUNDREDTH As Single
+    Private HUNDREDTH_TO_PIXEL As Single = 1.041666666667
+    Private PIXEL_TO_HUNDREDTH As Single = 1 / HUNDREDTH_TO_PIXEL
 
 #End Region
 
@@ -65,7 +65,7 @@ Partial Public Class MITAREXPrintControl
     Private mrectPage As Drawing.Rectangle
     Private msFooterCols() As String
     Private miCurrLineHeight As Single
-    Private mhtFormats As Hashtable
+    Private mhtFormats As New Hashtable
     Private miPrintPageNum As Integer
 
     Private mlastTable As Hashtable
@@ -84,7 +84,7 @@ Partial Public Class MITAREXPrintControl
 
     Private mbDashedLinePrinting As Boolean
 
-    Private mMargins As Printing.Margins
+    Private mMargins As New Printing.Margins
     Private mDefaultBounds As Drawing.Rectangle
     Private mDefaultMargins As Printing.Margins
 
@@ -109,7 +109,7 @@ Partial Public Class MITAREXPrintControl
     Private miBrushStyle As Integer
 
     'This object will be used to calculate locations for text
-    Private oRtf As RichTextBox
+    Private oRtf As New RichTextBox
     Private mbIsRtfDoc As Boolean
     Private miOrigPrintPageNum As Integer
     Private msngCurrZoom As Single
@@ -965,6 +965,9 @@ Partial Public Class MITAREXPrintControl
         Set(ByVal value As String)
             '=================================================================
             msTableSep = value
+            ' The first character separates columns, the second rows (TableSep = "|" & Chr(230)).
+            msColSep = Mid(value, 1, 1)
+            msRowSep = Mid(value, 2)
         End Set
     End Property
 
@@ -1113,7 +1116,7 @@ Partial Public Class MITAREXPrintControl
     Public Overrides Property Font() As Font
         '=================================================================
         Get
-            Font = mfnt
+            Font = If(mfnt, MyBase.Font)
         End Get
         Set(ByVal value As Font)
             '=================================================================

@@ -382,8 +382,11 @@ namespace SqlServer
                     if (p >= 0 && (t[p].Is("INTO") || t[p].Is("TABLE")))
                     {
                         int q = Prev(t, p - 1);
-                        if (t[p].Is("INTO") ? !(q >= 0 && t[q].Is("INSERT")) : (q >= 0 && t[q].Is("CREATE")))
+                        // SELECT ... INTO TEMP "#x"; CREATE TEMP TABLE "#x"
+                        if (t[p].Is("INTO") && !(q >= 0 && t[q].Is("INSERT")))
                             t[p] = new Tok(K.Word, t[p].Text + " TEMP");
+                        else if (t[p].Is("TABLE") && q >= 0 && t[q].Is("CREATE"))
+                            t[q] = new Tok(K.Word, t[q].Text + " TEMP");
                     }
                 }
                 else if (k.Kind == K.Word && k.Is("dbo"))

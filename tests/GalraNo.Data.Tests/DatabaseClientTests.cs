@@ -145,6 +145,10 @@ namespace GalraNo.Data.Tests
                 Assert.Equal("A:a", reader["Shown"].GetString());
                 Assert.False(reader.Read());
             }
+            // A #temp table made by CREATE TABLE, as by SELECT ... INTO, lives for the connection.
+            db.ExecuteNonQuery("CREATE TABLE #t34_names (item_name varchar(20))");
+            db.ExecuteNonQuery("INSERT INTO #t34_names SELECT item_name FROM user_pref WHERE enterprise_id = @e", new SmartParam("@e", Enterprise));
+            Assert.Equal(2m, db.ExecuteScalar("SELECT COUNT(*) FROM #t34_names"));
         }
 
         // A DSN whose driver is a SQL Server one (here FreeTDS's, at the port where PostgreSQL, which speaks no TDS,

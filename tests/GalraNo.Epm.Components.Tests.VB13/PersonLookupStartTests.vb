@@ -89,14 +89,23 @@ Public Class PersonLookupStartTests
     End Sub
 
 
-    ' The lookup as 139 opens it for a patient search: Go first checks the database object it was
-    ' handed (never connected here); that check fails, its error message is the only window, and
-    ' neither the lookup nor the person editor opens. (Lookup and editor share this check, so one
-    ' test covers both entries.)
+    ' The lookup as 139 opens it for a patient search, on the session's misc and database objects (the database
+    ' opened from the INI file and DSN NGProd). Go first checks the database object's preference caches (170's
+    ' CheckValidCache): the secondary practice cache that it reads has no table in 267's InitApp, so the check fails,
+    ' the lookup drops the session's objects for new ones, which know no practice, and says so; neither the lookup
+    ' nor the person editor opens. (Lookup and editor share this check, so one test covers both entries.)
     <Fact>
-    Public Sub PatientLookupStopsAtTheDatabaseCheck()
+    Public Sub PatientLookupStopsAtThePreferenceCacheCheck()
+        EpmDatabase.Ready()
         Dim oMisc As New MITAREXMisc
-        Dim oLookup As New ZENREROPersonLookup(oMisc, New NGEPMCDB, Nothing, Nothing, Nothing, Nothing, Nothing)
+        oMisc.ErrorLogfile = IO.Path.Combine(IO.Path.GetTempPath(), "personlookup-tests.log")
+        oMisc.User = "93401"
+        oMisc.PracticeID = "9341"
+        oMisc.EnterpriseID = "93401"
+        Dim oODBC As New NGEPMCDB
+        oODBC.MMMisc = oMisc
+        Assert.Equal(-1S, oODBC.DBInitEnvironment())
+        Dim oLookup As New ZENREROPersonLookup(oMisc, oODBC, Nothing, Nothing, Nothing, Nothing, Nothing)
         oLookup.Mode = SearchMode.ngSearchPatients
         Dim shown As New List(Of String)
         Dim ex = Record.Exception(Sub() UiDriver.Run(Function()
@@ -104,11 +113,13 @@ Public Class PersonLookupStartTests
                                                           Return True
                                                       End Function,
                                                       Sub(form)
-                                                          shown.Add(form.GetType().Name)
+                                                          Dim text = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                                          shown.Add(If(text Is Nothing, form.GetType().Name, CStr(text.GetValue(form))))
                                                           form.Close()
                                                       End Sub))
         Assert.Null(ex)
-        Assert.Equal(New String() {"MessageBoxForm"}, shown.ToArray())
+        Assert.False(oODBC.CheckValidCache())
+        Assert.Equal(New String() {"No practice id was passed to Person Lookup:  ."}, shown.ToArray())
     End Sub
 
 End Class

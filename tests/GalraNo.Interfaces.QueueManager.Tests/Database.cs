@@ -23,6 +23,46 @@ namespace GalraNo.Interfaces.QueueManager.Tests
         public const string EnterpriseName = "Holding Tank Enterprise";
         public const string PracticeName = "Holding Tank Practice";
 
+        /// <summary>
+        /// The EPM database that 170 opens for the licence check, as db/setup.sh leaves a machine: the SQL Server
+        /// stand-in on 127.0.0.1:1433 (started here when none listens) and NGConfig.INI naming its DSN (NGProd) in the
+        /// Windows folder, here one of the run's own.
+        /// </summary>
+        public static void EpmWindowsFolder()
+        {
+            if (!Listening())
+            {
+                string exe = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServer.exe");
+                var server = System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("mono", "\"" + exe + "\" 1433") { UseShellExecute = false });
+                AppDomain.CurrentDomain.ProcessExit += (s, e) => { if (!server.HasExited) server.Kill(); };
+                for (int i = 0; i < 100 && !Listening(); i++)
+                    System.Threading.Thread.Sleep(100);
+            }
+            string windows = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "queue-manager-windows");
+            System.IO.Directory.CreateDirectory(windows);
+            // 110's significant-event log names the file in lower case.
+            foreach (string name in new[] { "NGConfig.INI", "ngconfig.ini" })
+                System.IO.File.WriteAllLines(System.IO.Path.Combine(windows, name),
+                    new[] { "[Data Sources]", "Source1=NGProd", "[NGProd]", "UID=" + DbUser, "PWD=" + DbPassword });
+            Environment.SetEnvironmentVariable("WINDIR", windows);
+        }
+
+        private static bool Listening()
+        {
+            try
+            {
+                using (var c = new System.Net.Sockets.TcpClient())
+                {
+                    c.Connect("127.0.0.1", 1433);
+                    return true;
+                }
+            }
+            catch (System.Net.Sockets.SocketException)
+            {
+                return false;
+            }
+        }
+
         public static DatabaseClient Open()
         {
             if (InstanceMgr.ProcessInstance == null)

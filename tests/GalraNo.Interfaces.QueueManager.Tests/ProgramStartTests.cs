@@ -21,6 +21,7 @@ namespace GalraNo.Interfaces.QueueManager.Tests
 
         public ProgramStartTests()
         {
+            Database.EpmWindowsFolder();
             using (var db = Database.Open())
             {
                 Database.AddPractice(db);
@@ -54,7 +55,12 @@ namespace GalraNo.Interfaces.QueueManager.Tests
                 {
                     run.LoginShown = true;
                     if (run.LoginSubmitted)
+                    {
+                        // Refused by the licence check, the screen stays open for another try: the user gives up.
+                        if (run.Messages.Exists(m => m.Contains("License Validation Failed")))
+                            form.Close();
                         continue;
+                    }
                     run.LoginSubmitted = true;
                     try
                     {
@@ -64,14 +70,14 @@ namespace GalraNo.Interfaces.QueueManager.Tests
                         practice.SelectedIndex = practice.Items.IndexOf(Database.PracticeName);
                         form.Controls.Find("txtUserName", true)[0].Text = Login;
                         form.Controls.Find("txtPassword", true)[0].Text = Password;
-                        ((Button)form.Controls.Find("btnLogon", true)[0]).PerformClick();
+                        // Pressed after this tick returns, so that the timer closes the boxes the logon shows.
+                        var logon = (Button)form.Controls.Find("btnLogon", true)[0];
+                        form.BeginInvoke((Action)(() => { try { logon.PerformClick(); } catch (Exception ex) { run.LoginFailure = ex; } }));
                     }
                     catch (Exception ex)
                     {
                         run.LoginFailure = ex;
                     }
-                    if (form.Visible)
-                        form.Close();
                 }
                 else if (name == "MessageBoxForm")
                 {
@@ -125,11 +131,10 @@ namespace GalraNo.Interfaces.QueueManager.Tests
             Assert.Null(error);
 
             Assert.True(run.LoginShown, "no login screen; windows: " + string.Join(" | ", run.OtherWindows) + "; messages: " + string.Join(" | ", run.Messages));
-            // The user and password are right: the logon goes on to the licence check, whose licence object opens
-            // the licence database through 170, which reads its INI path through kernel32: the check does not pass.
-            Assert.IsType<DllNotFoundException>(run.LoginFailure);
-            Assert.Contains("kernel32", run.LoginFailure.Message);
-            Assert.Contains("ValidateLicense", run.LoginFailure.StackTrace);
+            // The user and password are right: the logon goes on to the licence check (its licence cache read
+            // through 170 from the EPM database), which refuses, and the queue window never opens.
+            Assert.Null(run.LoginFailure);
+            Assert.Contains(run.Messages, m => m.Contains("License Validation Failed"));
             Assert.False(run.QueueWindowShown);
         }
     }

@@ -58,6 +58,8 @@ namespace GalraNo.PatientPortal.Models.Tests
             finally
             {
                 relay.Stop();
+                // The relay's consumer thread is a foreground thread: unloading its domain ends it, so the run can end.
+                AppDomain.Unload(domain);
                 File.Delete(Path.Combine(bin, "GaldaRelServices.dat"));
             }
         }

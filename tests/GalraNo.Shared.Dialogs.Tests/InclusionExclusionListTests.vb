@@ -84,6 +84,42 @@ Public Class InclusionExclusionListTests
         Assert.Equal(New Integer() {5003}, chosen.Select(Function(u) u.UserID).ToArray())
     End Sub
 
+    ' Sharing through the share dialog: Add opens the user picker, the user picked is shared with (a user_patient_share
+    ' row from the list's owner) and the dialog lists him.
+    <Fact>
+    Public Sub ShareDialogSharesTheListWithThePickedUser()
+        Dim listed As New List(Of String)
+        Dim bAdded As Boolean = False
+        UiDriver.Run(
+            Function()
+                Using dlg As New ShareInclusionListDlg(5002, Enterprise, Practice)
+                    dlg.ShowDialog()
+                End Using
+                Return True
+            End Function,
+            Sub(form)
+                If TypeOf form Is SelectUsersDlg Then
+                    Dim lvwUsers = UiDriver.Find(Of ListView)(form, "lvwUsers")
+                    For Each item As ListViewItem In lvwUsers.Items
+                        item.Selected = (item.Name = "5003")
+                    Next
+                    UiDriver.Find(Of Button)(form, "btnAdd").PerformClick()
+                    UiDriver.Find(Of Button)(form, "btnOK").PerformClick()
+                ElseIf TypeOf form Is ShareInclusionListDlg AndAlso Not bAdded Then
+                    bAdded = True
+                    UiDriver.Find(Of Button)(form, "btnAdd").PerformClick()
+                    listed.AddRange(UiDriver.Find(Of System.Windows.Forms.ListBox)(form, "lstUsers").Items.Cast(Of Object).Select(Function(i) i.ToString()))
+                    form.Close()
+                Else
+                    form.Close()
+                End If
+            End Sub)
+
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM user_patient_share WHERE enterprise_id = @e AND from_user_id = 5002 AND user_id = 5003", New SmartParam("@e", Enterprise)))
+        Assert.Equal(1, listed.Count)
+        Assert.Contains("Cole", listed(0))
+    End Sub
+
     ' Adding a patient puts him on the user's inclusion list, audits the insert and copies the
     ' patient to the list of the user it is shared with.
     <Fact>

@@ -2,6 +2,8 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.ServiceModel
+Imports GalraNo.Core
+Imports GalraNo.Data
 Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Epm.Components.Odbc
 Imports GalraNo.Epm.Components.SignificantEvents
@@ -11,13 +13,13 @@ Imports GalraNo.Hie.Gateway.Contracts.PatientServices.DataContracts
 Imports GalraNo.Shared.ExternalMpi
 Imports HieGatewayPatientService
 
-' The external MPI lookup (005) reads its settings through the EPM database object (part 170): whether the
-' practice uses an external MPI, its external system, its trust level and the gateway's discovery address
-' (sys_info.hie_gateway_discovery_svc_url). That object is started by the EPM session (DBInitEnvironment), which
-' reads its INI through kernel32 and the login through advapi32's GetUserName and then connects; the connection
-' waits for the SQL Server stand-in, so here it never holds one. The tests set the trust level through the
-' lookup's own property and put the discovery address where GetExternalSystemID would have left it, then take the
-' lookup's gateway path against the gateway stand-in.
+' The external MPI lookup (005) on the EPM session's database object (170, opened from the INI file and DSN NGProd
+' on the SQL Server stand-in, EpmDatabase). Go turns the lookup on from the practice's preference, which 170 reads
+' through 267's preference cache; that cache answers nothing here (267's AppClassInit finds no table for its
+' functions cache), so Go leaves the lookup in GalraNo-only mode and never reads the external system, its trust
+' level or the gateway's discovery address. The gateway tests set the trust level through the lookup's own property
+' and put the discovery address where GetExternalSystemID would have left it, then take the lookup's gateway path
+' against the gateway stand-in; the link tests keep the person's external ids in person_external_xref.
 Public Class ExternalMpiTests
     Implements IDisposable
 
@@ -53,14 +55,16 @@ Public Class ExternalMpiTests
 
     ''' <summary>The lookup as the person lookup (094) holds it: on the session's misc, database and events objects.</summary>
     Private Shared Function NewLookup(ByVal sDiscoveryUrl As String, ByVal sTrustedLinkInd As String) As NGCEMPI
+        EpmDatabase.Ready()
         Dim oMisc As New MITAREXMisc
         oMisc.SilentMode = True
         oMisc.ErrorLogfile = Path.Combine(Path.GetTempPath(), "externalmpi-tests.log")
-        oMisc.EnterpriseID = "00001"
-        oMisc.PracticeID = "0001"
-        oMisc.User = "5"
+        oMisc.EnterpriseID = "90050"
+        oMisc.PracticeID = "9005"
+        oMisc.User = "90050"
         Dim oODBC As New NGEPMCDB
         oODBC.MMMisc = oMisc
+        Assert.Equal(-1S, oODBC.DBInitEnvironment())
         Dim oEMPI As New NGCEMPI(oMisc, oODBC, New MITAREXSigEvents(oMisc, oODBC))
         GetType(NGCEMPI).GetField("msDiscoveryServiceUrl", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oEMPI, sDiscoveryUrl)
         oEMPI.TrustedLinkInd = sTrustedLinkInd
@@ -68,19 +72,37 @@ Public Class ExternalMpiTests
         Return oEMPI
     End Function
 
-    ' Go turns the lookup on from the practice's preferences, read through the database object. The session starts
-    ' that object before handing it over; its start gets past the Windows calls and stops at the connection (a
-    ' status of 0, no database client), so Go reads nothing and the lookup stays in GalraNo-only mode.
+    ' Go asks the practice's preference through the session's database object; 267's cache answers nothing, so the
+    ' lookup stays in GalraNo-only mode.
     <Fact>
-    Public Sub Go_StaysOffWhileTheSessionStartStopsAtTheConnection()
+    Public Sub Go_StaysOffWhileThePracticePreferenceCacheAnswersNothing()
         Dim oEMPI As NGCEMPI = NewLookup(Nothing, Nothing)
-        Dim oODBC = CType(GetType(NGCEMPI).GetField("mcODBC", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oEMPI), NGEPMCDB)
-        Assert.Equal(0S, oODBC.DBInitEnvironment())
-        Assert.Null(oODBC.GetDataBaseClient)
 
         oEMPI.Go()
 
         Assert.Equal(NGCEMPI.ngMPIMode.ngMPIModeGalraNoOnly, oEMPI.MPIMode)
+    End Sub
+
+    ' Linking a person to an external system keeps the person's id there; it is read back for that system, and a new
+    ' id from the index replaces it.
+    <Fact>
+    Public Sub PatientLink_KeepsThePersonsExternalIdAndTakesANewOne()
+        Dim oEMPI As NGCEMPI = NewLookup(Nothing, Nothing)
+        Dim sPersonID As String = Guid.NewGuid().ToString()
+        Using db As New DatabaseClient(New InstanceMgr("GalraNo.Shared.ExternalMpi.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+            db.ExecuteNonQuery("DELETE FROM person_external_xref WHERE external_system_id = 9005")
+            Try
+                oEMPI.CreatePatientLink(sPersonID, "E100", "9005")
+                oEMPI.NGPersonID = sPersonID
+                Assert.Equal("E100", oEMPI.GetExternalID("9005"))
+
+                Assert.True(oEMPI.UpdateExternalID(sPersonID, "E200"))
+                Assert.Equal("E200", oEMPI.GetExternalID("9005"))
+                Assert.Equal(1D, db.ExecuteScalar("SELECT COUNT(*) FROM person_external_xref WHERE external_system_id = 9005"))
+            Finally
+                db.ExecuteNonQuery("DELETE FROM person_external_xref WHERE external_system_id = 9005")
+            End Try
+        End Using
     End Sub
 
     ' A trusted link looks the person's external id up at the index, through the gateway's discovery and patient

@@ -4,8 +4,8 @@ Imports GalraNo.Shared.UserSecurity
 ''' <summary>
 ''' The login screen as the programs open it (ZENREROUserAccessToken.GetLoginScreen), filled in and
 ''' submitted by the test once it is shown. After a refused logon the screen logs the attempt as a
-''' significant event, whose statement joins strings with T-SQL's + (not taken by PostgreSQL until the
-''' shared T-SQL translation reaches GalraNo.Data): that is as far as the screen runs here.
+''' significant event through the EPM database object (170), which opens from the EPM INI file and the
+''' DSN NGProd on the SQL Server stand-in (EpmDatabase); a right password reaches the licence check.
 ''' </summary>
 Public Class LoginScreenTests
     Private Const UserId As Integer = 91002
@@ -13,6 +13,7 @@ Public Class LoginScreenTests
     Private Const Password As String = "Screen#Pass2"
 
     Public Sub New()
+        EpmDatabase.Ready()
         Using db = Database.Open()
             Database.AddUser(db, UserId, Login, Password, 91002)
             Database.SetPreference(db, 1754, "N")
@@ -52,20 +53,39 @@ Public Class LoginScreenTests
         Return attempt
     End Function
 
+    ''' <summary>The significant events logged for the test's login name.</summary>
+    Private Shared Function LoggedEvents() As List(Of String)
+        Dim events As New List(Of String)
+        Using db = Database.Open()
+            Using reader As New GalraNo.Data.SmartDataReader("SELECT sig_id, sig_msg FROM sig_events WHERE pre_mod = @p0 ORDER BY row_timestamp", db, New GalraNo.Data.SmartParam("@p0", Login))
+                While reader.Read()
+                    events.Add(reader.GetString(0) & " " & reader.GetString(1))
+                End While
+            End Using
+        End Using
+        Return events
+    End Function
+
     <Fact>
     Public Sub LoginScreen_RefusesAWrongPasswordAndStopsARightOneAtTheLicence()
+        Using db = Database.Open()
+            Database.Execute(db, "DELETE FROM sig_events WHERE pre_mod = @p0", Login)
+        End Using
         Using closer As New DialogCloser()
             Dim wrong As Attempt = SignOn("wrong")
             Assert.True(wrong.Shown)
             Assert.False(wrong.Result)
-            Assert.DoesNotContain(closer.Messages, Function(m) m.Contains("License Validation Failed"))
-            Assert.IsType(Of GalraNo.Data.SmartDBException)(wrong.Failure)
-            Assert.Contains("character varying +", wrong.Failure.Message)
+            Assert.Null(wrong.Failure)
+            Assert.Equal(New String() {"Invalid login attempt. Please try again."}, closer.Messages.ToArray())
+            Assert.Equal(New String() {"72 Invalid Login Attempt - Username/Password"}, LoggedEvents().ToArray())
 
             Dim right As Attempt = SignOn(Password)
             Assert.False(right.Result)
+            Assert.Null(right.Failure)
             Assert.Contains(closer.Messages, Function(m) m.Contains("License Validation Failed"))
-            Assert.IsType(Of GalraNo.Data.SmartDBException)(right.Failure)
+        End Using
+        Using db = Database.Open()
+            Database.Execute(db, "DELETE FROM sig_events WHERE pre_mod = @p0", Login)
         End Using
     End Sub
 End Class
