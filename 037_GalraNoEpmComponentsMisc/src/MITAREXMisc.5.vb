@@ -24,7 +24,7 @@ Partial Public Class MITAREXMisc
         Dim sType As String = String.Empty
 
         ' The runtime type name decides the styling, and types not listed are ignored.
-        sType = TypeName(acLabels(iControlIndex)).Trim.ToUpper
+        sType = TypeName(acLabels(iControlIndex)).Trim.ToUpper.Replace("MITAREX", "NGEPMC")
 
         If bIsRequired Then
             Select Case sType
@@ -252,7 +252,7 @@ PROC_ERR:
 
     Public Sub UOTextMoney(ByRef cCtrl As Object, Optional ByRef vType As Object = Nothing, Optional ByRef vMin As Object = Nothing, Optional ByRef vMax As Object = Nothing)
 
-        Select Case UCase(TypeName(cCtrl))
+        Select Case UCase(TypeName(cCtrl)).Replace("MITAREX", "NGEPMC")
 
             Case "SICREDIT", "SIDBEDIT", "NGEPMCMASKEDCURRENCYBOXEX", "NGEPMCMASKEDLONGBOXEX"
 

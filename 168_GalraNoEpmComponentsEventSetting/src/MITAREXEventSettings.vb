@@ -130,7 +130,7 @@ Public Class MITAREXEventSettings
         mbHandledNewCombo = False
         ' Dispatch uses the runtime type name in upper case. A control type not listed below
         ' gets no handling beyond the timer stamp.
-        sTrimName = TypeName(oCtrl).Trim().ToUpper()
+        sTrimName = TypeName(oCtrl).Trim().ToUpper().Replace("MITAREX", "NGEPMC")
         ' Every call stamps seconds since midnight, so any handled event counts as activity.
         ' For example, 13:30:00 gives 48600.
         mcODBC.LogoutTimer = CInt(DateAndTime.Timer)

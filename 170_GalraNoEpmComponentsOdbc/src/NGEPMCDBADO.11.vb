@@ -40,7 +40,7 @@ Partial Public Class NGEPMCDBADO
 
 		iError = 0
 
-		sCtrlName = UCase(TypeName(oCtrl))
+		sCtrlName = UCase(TypeName(oCtrl)).Replace("MITAREX", "NGEPMC")
 
 		' now do the selected item in the grid.
 		If InStr(1, "AXSSCOMBOBOXEX,SSCOMBOBOXEX,VASPREAD,NGEPMCSPREAD,LISTBOX,SFTTREE,NGEPMCLISTBOX,NGEPMCCOMBOEX", sCtrlName) >

@@ -163,7 +163,7 @@ Partial Public Class NGEPMCDBADO
                 sTemp = sVal
             End If
 
-            sControl = UCase(TypeName(oTrans(i)))
+            sControl = UCase(TypeName(oTrans(i))).Replace("MITAREX", "NGEPMC")
             Select Case sControl
 
                 Case "LABEL", "NGEPMCLABEL"

@@ -468,7 +468,7 @@ Partial Public Class NGEPMCDBADO
                         lMaxLength = oWidth(l)
                         ' Controls are matched by upper-cased runtime type name. Any other
                         ' type keeps its current length.
-                        sObjectName = UCase(TypeName(oTrans(l)))
+                        sObjectName = UCase(TypeName(oTrans(l))).Replace("MITAREX", "NGEPMC")
                         Select Case sObjectName
                             Case "NGEPMCMASKEDTEXTBOXEX", "TEXTBOX", "SSDROPDOWNEDIT", "MASKEDBOX"
                                 oTrans(l).MaxLength = lMaxLength

@@ -485,7 +485,7 @@ Partial Public Class NGEPMCDBADO
 		If sTrans = "SEL" OrElse sTrans = "SP_" Then
 			iReturn = DBLoadMulti(oTrans, cTrans, iNumCols, lNumRows)
 		ElseIf sTrans = "REP" OrElse sTrans = "INS" Then
-			Select Case UCase(TypeName(oTrans))
+			Select Case UCase(TypeName(oTrans)).Replace("MITAREX", "NGEPMC")
 				Case "SSCOMBOBOXEX", "AXSSCOMBOBOXEX", "NGEPMCCOMBOEX"
 					iReturn = -1
 					' REP first deletes the rows that match Where, then inserts the selected

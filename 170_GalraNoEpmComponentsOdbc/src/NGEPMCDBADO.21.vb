@@ -279,7 +279,7 @@ LExit:
         'Find the checked values from the list
         s = sColumn & " IN ("
         'UPGRADE_WARNING: Couldn't resolve default property of object oCtrl.X. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-        sCtrl = UCase(TypeName(oCtrl))
+        sCtrl = UCase(TypeName(oCtrl)).Replace("MITAREX", "NGEPMC")
 
 
         If sCtrl = "SSCOMBOBOXEX" OrElse sCtrl = "AXSSCOMBOBOXEX" OrElse sCtrl = "NGEPMCCOMBOEX" Then

@@ -152,6 +152,12 @@ Err:
          gsCountryKey = mcMisc.CountryKey
       End If
 
+      ' 267's catalogue (InitApp) keeps each practice preference cache in its own block of a hundred keys.
+      Dim eCache As CacheNameEnum = PracticePrefCache(ePref)
+      If eCache <> CacheNameEnum.ngCacheNameUndefined Then
+         Return GetPref(eCache, ePref - mcApp.GetBase(eCache) Mod 1000, bFormatRaw, mcApp.GetBase(eCache) Mod 1000)
+      End If
+
       ' Preference IDs are grouped in blocks above 1000, and each block selects a cache. The
       ' block offset is subtracted before the call and passed along for error messages. For
       ' example, ePref 1205 gives iBinaryType 205, which selects the SmartView cache with

@@ -65,7 +65,7 @@ Partial Public Class NGEPMCDBADO
 
         ' The type name picks the item layout below, so a control class of any other name falls to
         ' the Case Else layouts that use Items.Add.
-        sCtrlType = TypeName(cCtrl).Trim.ToUpper
+        sCtrlType = TypeName(cCtrl).Trim.ToUpper.Replace("MITAREX", "NGEPMC")
 
         Select Case sPrefix
             '

@@ -1,7 +1,8 @@
 ' Members of NGEPMCDBADO that its other files call and none declares, written from those callers:
 ' DBLoadArray (the INGEPMCDB select into a (column, row) string array, on the same SQL building and
-' statement path as DBLoadArrayDS), CheckCache (the master-cache loader that GetPref and
-' LoadFromCache use) and RETURN_GOOD (DBTransText's success code, -1 like DBStartTrans).
+' statement path as DBLoadArrayDS, with the column formats that take several selected columns joined),
+' CheckCache (the master-cache loader that GetPref and LoadFromCache use), PracticePrefCache (the
+' practice cache of a preference key) and RETURN_GOOD (DBTransText's success code, -1 like DBStartTrans).
 Imports GalraNo.Epm.Components.App
 
 Partial Public Class NGEPMCDBADO
@@ -34,6 +35,11 @@ Partial Public Class NGEPMCDBADO
 
         SyncLock mobjLock
             Try
+                ' A stored procedure's parameters are read from the database first, as DBLoadArrayDS does.
+                If Not cTrans.Procedure Is Nothing AndAlso cTrans.Procedure.ProcedureName <> String.Empty Then
+                    DBLoadProcedureParms(cTrans.Procedure.ProcedureName)
+                End If
+
                 If cTrans.GenSQL <> 2 Then
                     Dim sStartColumn As String = String.Empty
                     If Trim(cTrans.VarColumns) <> String.Empty Then
@@ -85,6 +91,8 @@ Partial Public Class NGEPMCDBADO
                 End If
 
                 If iResult <> -1 OrElse mDbReader Is Nothing OrElse mDbReader.IsClosed Then
+                    ' The transaction that DBStartTrans began ends here too, so the next statement starts its own.
+                    DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBLoadArray")
                     ReDim asSQLData(0, 0)
                     lNumRows = 0
                     DBLoadArray = iResult
@@ -93,12 +101,15 @@ Partial Public Class NGEPMCDBADO
 
                 ' Rows are gathered first, because the array's last bound is the row count.
                 Dim lRows As New List(Of String())
+                Dim iSelected As Short = iNumCols
+                Dim iVarCols As Short = If(cTrans.GenSQL = 2, 0S, ColumnCount(cTrans.VarColumns))
+                iNumCols = JoinedColumnCount(cTrans, iVarCols, iSelected)
                 Do While DbDataReaderRead()
-                    Dim asRow(iNumCols) As String
-                    For iCol As Short = 1 To iNumCols
-                        asRow(iCol) = GetString(mDbReader, iCol, iLen)
+                    Dim asSelected(iSelected) As String
+                    For iCol As Short = 1 To iSelected
+                        asSelected(iCol) = GetString(mDbReader, iCol, iLen)
                     Next iCol
-                    lRows.Add(asRow)
+                    lRows.Add(JoinColumns(cTrans, iVarCols, asSelected, iNumCols))
                     If cTrans.MaxRecords > 0 AndAlso lRows.Count >= cTrans.MaxRecords Then Exit Do
                 Loop
 
@@ -110,12 +121,18 @@ Partial Public Class NGEPMCDBADO
                     Next iCol
                 Next lRow
                 cTrans.Rows = lNumRows
+                ' A subset select (Subset) is read whole in one pass, so that pass is its last.
+                If cTrans.Subset Then
+                    cTrans.SubsetPass = cTrans.SubsetPass + 1S
+                    cTrans.SubsetLast = True
+                End If
 
                 iResult = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBLoadArray")
                 DBLoadArray = iResult
 
             Catch ex As Exception
                 Call LogDBError(ex, Nothing)
+                DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBLoadArray")
                 ReDim asSQLData(0, 0)
                 lNumRows = 0
                 DBLoadArray = 0
@@ -126,9 +143,101 @@ Partial Public Class NGEPMCDBADO
     End Function
 
     ''' <summary>
+    ''' Selected columns that one column format takes together, as the callers select them: a name as first, middle
+    ''' and last name (mmFormatFullName, mmFormatFirstLastName, mmFormatFullNameLFM), as last and first name
+    ''' (mmFormatLastFirstName) or as first and last name (ngName), a time-zoned date or time as the value and its
+    ''' zone id (the ...TZ formats). FormatCol counts the columns of Columns, after the VarColumns.
+    ''' </summary>
+    Private Shared Function FormatSpan(ByVal eFormat As TransTypeFormat) As Short
+        If eFormat = TransTypeFormat.ngName Then Return 2
+        Select Case eFormat Mod 1000
+            Case TransTypeFormat.mmFormatFullName, TransTypeFormat.mmFormatFirstLastName, TransTypeFormat.mmFormatFullNameLFM
+                Return 3
+            Case TransTypeFormat.mmFormatLastFirstName, TransTypeFormat.mmFormatDateTimeDateTimeTZ, TransTypeFormat.mmFormatDateTimeDateTime2TZ,
+                 TransTypeFormat.mmFormatDateTimeTimeTZ, TransTypeFormat.mmFormatDateTimeDateTimeSSTZ, TransTypeFormat.mmFormatDateTimeDateTime2SSTZ,
+                 TransTypeFormat.mmFormatTimeChar4TZ, TransTypeFormat.mmFormatDateTimeShortDateTimeTZ, TransTypeFormat.mmFormatDateTimeShortDateTZ,
+                 TransTypeFormat.mmFormatDateTimeShortDateMMDDYYTZ
+                Return 2
+            Case Else
+                Return 1
+        End Select
+    End Function
+
+    ''' <summary>The number of columns in a column list (commas inside parentheses or quotes do not count).</summary>
+    Private Shared Function ColumnCount(ByVal sColumns As String) As Short
+        If Trim(sColumns) = String.Empty Then Return 0
+        Dim iCount As Short = 1, iDepth As Integer = 0, bQuoted As Boolean = False
+        For Each c As Char In sColumns
+            If c = "'"c Then
+                bQuoted = Not bQuoted
+            ElseIf Not bQuoted AndAlso c = "("c Then
+                iDepth += 1
+            ElseIf Not bQuoted AndAlso c = ")"c Then
+                iDepth -= 1
+            ElseIf Not bQuoted AndAlso iDepth = 0 AndAlso c = ","c Then
+                iCount += 1S
+            End If
+        Next
+        Return iCount
+    End Function
+
+    Private Shared Function JoinedColumnCount(ByVal cTrans As MITAREXTransType, ByVal iVarCols As Short, ByVal iSelected As Short) As Short
+        Dim iCols As Short = iVarCols, iNext As Short = iVarCols + 1S, iFormat As Short = 1
+        Do While iNext <= iSelected
+            iNext += FormatSpan(cTrans.FormatCol(iFormat))
+            iFormat += 1S
+            iCols += 1S
+        Loop
+        Return iCols
+    End Function
+
+    ''' <summary>
+    ''' One row's columns with each multi-column format's columns joined into one: "First Middle Last" (or "First Last"),
+    ''' "Last, First Middle", "Last, First", and a time-zoned value as the value (the zone id is the reference the
+    ''' value was written in).
+    ''' </summary>
+    Private Shared Function JoinColumns(ByVal cTrans As MITAREXTransType, ByVal iVarCols As Short, ByVal asSelected() As String, ByVal iCols As Short) As String()
+        Dim asRow(iCols) As String
+        Dim iSel As Short = 1
+        For iCol As Short = 1 To iCols
+            Dim eFormat As TransTypeFormat = If(iCol > iVarCols, cTrans.FormatCol(iCol - iVarCols), TransTypeFormat.mmFormatText)
+            Dim iSpan As Short = If(iCol > iVarCols, FormatSpan(eFormat), 1S)
+            Dim asPart(2) As String
+            For i As Short = 0 To iSpan - 1S
+                asPart(i) = If(iSel + i < asSelected.Length, Trim(asSelected(iSel + i)), String.Empty)
+            Next i
+            Select Case If(eFormat = TransTypeFormat.ngName, TransTypeFormat.mmFormatFullName, eFormat Mod 1000)
+                Case TransTypeFormat.mmFormatFullName, TransTypeFormat.mmFormatFirstLastName
+                    asRow(iCol) = Join(asPart.Where(Function(x) x <> String.Empty).ToArray(), " ")
+                Case TransTypeFormat.mmFormatFullNameLFM
+                    asRow(iCol) = Trim(asPart(2) & ", " & Trim(asPart(0) & " " & asPart(1)))
+                Case TransTypeFormat.mmFormatLastFirstName
+                    asRow(iCol) = Trim(asPart(0) & ", " & asPart(1))
+                Case Else
+                    asRow(iCol) = If(iSpan = 1, asSelected(iSel), asPart(0))
+            End Select
+            If iSpan > 1 AndAlso asRow(iCol) = "," Then asRow(iCol) = String.Empty
+            iSel += iSpan
+        Next iCol
+        Return asRow
+    End Function
+
+    ''' <summary>
+    ''' The cache of 267's catalogue whose block of a hundred preference keys (its iBase, set by InitApp) holds the
+    ''' key; ngCacheNameUndefined when none does.
+    ''' </summary>
+    Private Function PracticePrefCache(ByVal ePref As PreferenceKeyID) As CacheNameEnum
+        For Each eCache As CacheNameEnum In [Enum].GetValues(GetType(CacheNameEnum))
+            If mcApp.GetBase(eCache) > 0 AndAlso mcApp.GetBase(eCache) = ePref - ePref Mod 100 Then Return eCache
+        Next
+        Return CacheNameEnum.ngCacheNameUndefined
+    End Function
+
+    ''' <summary>
     ''' Makes sure the cache named holds current rows: on its first use, and again once its refresh
     ''' interval (GetTimerInc, seconds) has passed, it is read from its table with the where clause that
-    ''' InitWhere set. A single-row (preference) cache also gets each column's display form. Returns -1
+    ''' InitWhere set. A single-row (preference) cache also gets each column's display form (its format, an
+    ''' indicator column True or False). Returns -1
     ''' when the cache is ready, else the failing DBLoadArray result (0 with no table).
     ''' </summary>
     Private Function CheckCache(ByVal eCacheName As CacheNameEnum) As Short
@@ -162,10 +271,16 @@ Partial Public Class NGEPMCDBADO
         If mcApp.GetCacheType(eCacheName) = CacheTypeEnum.mmCacheTypeSingle Then
             Dim avProcessed(iCols) As Object
             Dim iFormats As Short = mcApp.GetFormatUBound(eCacheName)
+            Dim asColumns() As String = Split(mcApp.GetColumns(eCacheName), ",")
             For iCol As Short = 1 To iCols
                 Dim sValue As String = If(lRows > 0, asData(iCol, 1), String.Empty)
-                If iCol <= iFormats AndAlso mcApp.GetFormat(eCacheName, iCol) <> 0 Then
-                    avProcessed(iCol) = DBFormat(sValue, mcApp.GetFormat(eCacheName, iCol), True)
+                Dim iFormat As Short = If(iCol <= iFormats, mcApp.GetFormat(eCacheName, iCol), 0S)
+                ' A Y/N column (format YesNo, or an indicator column *_ind) is a Boolean for the screens, which test it as one.
+                If iFormat = 0 AndAlso iCol <= asColumns.Length AndAlso LCase(Trim(asColumns(iCol - 1))).EndsWith("_ind") Then iFormat = TransTypeFormat.mmFormatYesNo
+                If iFormat = TransTypeFormat.mmFormatYesNo Then
+                    avProcessed(iCol) = (UCase(Trim(sValue)) = "Y")
+                ElseIf iFormat <> 0 Then
+                    avProcessed(iCol) = DBFormat(sValue, iFormat, True)
                 Else
                     avProcessed(iCol) = sValue
                 End If

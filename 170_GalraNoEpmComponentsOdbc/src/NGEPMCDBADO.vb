@@ -533,7 +533,7 @@ Partial Public Class NGEPMCDBADO
 
         ' Matching uses the run-time type name in upper case, so any other control type is never
         ' treated as deselected.
-        Select Case TypeName(cCtrl).ToUpper
+        Select Case TypeName(cCtrl).ToUpper.Replace("MITAREX", "NGEPMC")
             Case "SSCOMBOBOXEX", "NGEPMCCOMBOEX"
                 Try
                     ' A blank first item also counts as deselecting. Any exception from a control

@@ -564,7 +564,8 @@ Public Enum TransTypeFormat
     ITypeNoFormat = mmFormatText
     TransFormatNumber = mmFormatInt
     TransFormatText = mmFormatText
-    ngName = mmFormatFullName
+    ' A user's name as first and last name (its one caller selects those two columns).
+    ngName = 20007
     ngNoFormat = mmFormatText
     ngNumber = mmFormatInt
     ngString = mmFormatText

@@ -382,7 +382,7 @@ Module modODBC
         Dim s As String = String.Empty
         Dim sControlType As String = String.Empty
 
-        sControlType = TypeName(oTrans).Trim().ToUpper()
+        sControlType = TypeName(oTrans).Trim().ToUpper().Replace("MITAREX", "NGEPMC")
 
         Select Case sControlType
             Case "LABEL", "NGEPMCLABEL"
@@ -1013,6 +1013,20 @@ Module modODBC
                 Else
                     sItem = "19" & Mid(sTemp, 7, 2) & "-" & Mid(sTemp, 1, 2) & "-" & Mid(sTemp, 4, 2)
                     Err.Raise(-2147221504, "NGEPMODBC::modODBC", "Internal coding error." & vbCrLf & "This format is no longer supported.")
+                End If
+
+            Case TransTypeFormat.mmFormatDate                               'ccyymmdd to mm/dd/ccyy and back
+                If bSwitch Then
+                    sItem = Mid(sTemp, 5, 2) & "/" & Mid(sTemp, 7, 2) & "/" & Mid(sTemp, 1, 4)
+                    If Trim(sItem) = "//" Then sItem = Nothing
+                Else
+                    sItem = Mid(sTemp, 7, 4) & Mid(sTemp, 1, 2) & Mid(sTemp, 4, 2)
+                End If
+
+            Case TransTypeFormat.mmFormatDateTimeTime                       'ccyy-mm-dd hh:mm to h:mm A/P
+                If bSwitch Then
+                    sTemp = Trim(Mid(sTemp, 12, 2) & Mid(sTemp, 15, 2))
+                    DBFormatConvertTime(sTemp, sItem)
                 End If
 
             Case TransTypeFormat.mmFormatDateTimeFullChar4

@@ -211,12 +211,15 @@ Partial Public Class MITAREXApp
 	''' described on avProcessed.
 	''' </summary>
 	Public Function GetProcessedData(ByRef eCacheName As CacheNameEnum, ByRef lPref As Integer) As Object
+		' A key past the cache's columns (one that other versions' callers name and this catalogue lacks) is unset.
+		If lPref > UBound(matCache(eCacheName).avProcessed) Then Return Nothing
 		GetProcessedData = matCache(eCacheName).avProcessed(lPref)
 	End Function
 
 	Public Function GetRawData(ByRef eCacheName As CacheNameEnum, ByRef lPref As Integer, ByRef lRow As Integer) As Object
 		' First index is the field (preference), second is the row, matching the layout built by
-		' ReDimRawData.
+		' ReDimRawData. A key past the cache's columns is unset, as in GetProcessedData.
+		If lPref > UBound(matCache(eCacheName).asRaw, 1) Then Return Nothing
 		GetRawData = matCache(eCacheName).asRaw(lPref, lRow)
 	End Function
 
@@ -316,22 +319,23 @@ Public Enum PrefCacheID
 	mmCacheIDPracTaxPrefs
 	mmCacheIDPreferredLocations
 	mmCacheIDPreferredSchedulingLocations
-	' Caches that InitWhere and ResetCache name; each has a slot of its own after the ones above.
-	mmCacheIDPracOldPrefs
-	mmCacheIDPracNonRevFilters
-	mmCacheIDPracRevFilters
-	mmCacheIDPracDoctorPrefs
-	mmCacheIDPracLocPrefs
-	mmCacheIDPracMAPrefs
-	mmCacheIDPracCompNonDoctorFilters
-	mmCacheIDPracCompNonRevFilters
-	mmCacheIDPracTranCodeFilter
-	mmCacheIDPracESTooltipPrefs
-	mmCacheIDPracCustomPrefs
-	mmCacheIDPracCustomFilters
-	mmCacheIDUserCompNonRevFilters
-	mmCacheIDUserESTooltipPrefs
-	mmCacheIDAttendingProviders1
+	' Another version's caches that InitWhere and ResetCache name (matCache slots): here the practice
+	' caches of InitApp that are read for the practice, and the user's work list display (user_wl_mgr_display_prefs).
+	mmCacheIDPracOldPrefs = CacheNameEnum.ngCacheNamePracBudgetPrefs
+	mmCacheIDPracNonRevFilters = CacheNameEnum.ngCacheNamePracASPrefs
+	mmCacheIDPracRevFilters = CacheNameEnum.ngCacheNamePracFormsPrefs
+	mmCacheIDPracDoctorPrefs = CacheNameEnum.ngCacheNamePracUDPrefs
+	mmCacheIDPracLocPrefs = CacheNameEnum.ngCacheNamePracAlertsPrefs
+	mmCacheIDPracMAPrefs = CacheNameEnum.ngCacheNamePracTasksPrefs
+	mmCacheIDPracCompNonDoctorFilters = CacheNameEnum.ngCacheNamePracDefaultsPrefs
+	mmCacheIDPracCompNonRevFilters = CacheNameEnum.ngCacheNamePracMiscPrefs
+	mmCacheIDPracTranCodeFilter = CacheNameEnum.ngCacheNamePracMiscPrefs2
+	mmCacheIDPracESTooltipPrefs = CacheNameEnum.ngCacheNamePracMiscPrefs3
+	mmCacheIDPracCustomPrefs = CacheNameEnum.ngCacheNamePracASPrefs2
+	mmCacheIDPracCustomFilters = CacheNameEnum.ngCacheNamePracTaxPrefs
+	mmCacheIDUserCompNonRevFilters = CacheNameEnum.ngCacheNameWLMgrDisplayPrefs
+	mmCacheIDUserESTooltipPrefs = CacheNameEnum.ngCacheNameASTooltipPrefs
+	mmCacheIDAttendingProviders1 = CacheNameEnum.ngCacheNameRenderingProviders1
 	' Person lookup (094): names its screens use.
 	ngPrefCacheUser = mmCacheIDUserPrefs
 	' Preferences (200): names its screens use; the numbered ones have no counterpart above.
@@ -442,14 +446,12 @@ Public Enum CacheNameEnum
 	ngCacheNamePracTaxPrefs
 	ngCacheNamePreferredSchedulingLocations
 	' Caches the database layer names that have no entry in InitApp; each takes the next slot.
-	xS_FUNCTIONS
 	ngSmartClientCache
 	ngSmartViewCache
 	ngReportCache
 	ngCSISCache
 	ngOtherPracticeCache
 	ngReportObjectCache
-	ngSecondaryPracticeCache
 	ngSmartPartsPrefCache
 	ngIpro4CentralizedConfigCache
 	ngWebfolders2PrefCache
@@ -468,6 +470,10 @@ Public Enum CacheNameEnum
 	ngPracPrinting
 	ngPracTemplates
 	ngPracWorkflow
+	' AppClassInit asks whether InitApp has set the catalogue up by another version's cache name, and
+	' CheckValidCache rebuilds "the practice pref cache" by one: here the practice preferences.
+	xS_FUNCTIONS = ngCacheNamePracticePrefs
+	ngSecondaryPracticeCache = ngCacheNamePracticePrefs
 	' Other names the database layer uses for the caches above.
 	ngPracticePrefCache = ngCacheNamePracticePrefs
 	ngPracPrefCache = ngCacheNamePracticePrefs

@@ -1378,8 +1378,8 @@ Public Enum PreferenceKeyID As Integer
     mmTaskAlertsFromAppointment = mmAlertsPApptInd
     mmAppointmentAlertsChart = mmAlertsPSysRefSchedulingSystem
     mmAlwaysDisplayAlerts = mmAlertsShowContinuousInd
-    ' A user's choice to see a source's alerts only once a session (115 SessionAlerts).
-    mmUserShowAlertsOnceInSession = 1025
+    ' A user's choice to see a source's alerts only once a session (115 SessionAlerts; its header names user pref 2007).
+    mmUserShowAlertsOnceInSession = mmAlertsUMShowContinuousInd
     ' Another version's names (005 ExternalMpi): external MPI on, the practice's own external systems
     ' (over the enterprise's) and its external system.
     EXTERNAL_MPI_IND = mmExternalMPIInd

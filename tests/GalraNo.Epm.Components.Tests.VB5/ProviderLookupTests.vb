@@ -1,9 +1,7 @@
 Imports GalraNo.Shared.ProviderLookup
 
-' The provider lookup (120) reads its lists and the providers through the EPM database object
-' (part 170), which is not connected here (its connection waits for the SQL Server stand-in), so
-' each of the lookup's database calls ends in its error handler. The tests take the lookup's paths up to those
-' calls.
+' The provider lookup's (120) checks of what the user typed, before it searches (its search on the database is
+' tests/GalraNo.Epm.Components.Tests.VB13/ProviderLookupTests.vb).
 Public Class ProviderLookupTests
 
     Private Shared Function NewLookup() As ProviderLookupForm
@@ -42,33 +40,6 @@ Public Class ProviderLookupTests
                      End Sub)
         Return shown
     End Function
-
-    ' Go stops at the lists' first database call: the type list is never filled, so the lookup
-    ' reports that error and the one of setting its type, and opens no window.
-    <Fact>
-    Public Sub GoStopsAtTheFirstDatabaseCall()
-        Dim shown As New List(Of String)
-        UiDriver.Run(Function()
-                         NewLookup().Go()
-                         Return True
-                     End Function,
-                     Sub(form)
-                         shown.Add(If(TypeOf form Is ProviderLookupForm, "lookup", MessageText(form)))
-                         form.Close()
-                     End Sub)
-        Assert.Equal(2, shown.Count)
-        Assert.Contains("ProviderLookupForm.SetupDropdownsExit", shown(0))
-        Assert.Contains("ProviderLookupForm.GoExit", shown(1))
-    End Sub
-
-    ' A search by name passes the checks and reaches the search's database call (DBTransMulti of the
-    ' unopened database object reports its lost connection).
-    <Fact>
-    Public Sub SearchByNameReachesTheDatabaseCall()
-        Dim shown = Find("Smith", "")
-        Assert.Contains(shown, Function(s) s.Contains("Database connection has been interrupted"))
-        Assert.DoesNotContain(shown, Function(s) s.Contains("search criteria") OrElse s.Contains("invalid NPI"))
-    End Sub
 
     <Fact>
     Public Sub SearchWithoutCriteriaIsRefused()

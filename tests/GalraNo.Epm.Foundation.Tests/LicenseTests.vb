@@ -8,23 +8,50 @@ Imports GalraNo.Shared.Licensing.License
 ''' </summary>
 Public Class LicenseTests
 
+    ' The sign-on's licence check on the EPM database: a product with no stored licence, and one whose stored key does not
+    ' decrypt, are refused with the reason shown.
     <Fact>
-    Public Sub ValidateLicense_RefusesAProductWithoutAStoredLicenceAndReportsIt()
-        Dim sLog As String = Path.Combine(Path.GetTempPath(), "epm-foundation-license-" & Guid.NewGuid().ToString("N") & ".log")
-        Dim oMisc As New MITAREXMisc
-        oMisc.SilentMode = True
-        oMisc.ErrorLogfile = sLog
-        Dim oODBC As New NGEPMCDB
-        oODBC.MMMisc = oMisc
-        Dim oLicense As New ZENREROLicense(oMisc, oODBC)
+    Public Sub ValidateLicense_RefusesAProductWithoutAValidStoredLicenceAndShowsWhy()
+        Using session As New EpmSession(93506, "9356", "93506")
+            session.Exec("DELETE FROM license_mstr WHERE product_id = 'ICSRS'")
+            session.Exec("INSERT INTO license_mstr (product_id, license_key) VALUES ('ICSRS', 'not a licence')")
+            Try
+                Dim oLicense As New ZENREROLicense(session.Misc, session.Odbc)
+                Dim bEpm, bScanning As Boolean
+                Dim shown = EpmSession.Shown(Sub()
+                                                 bEpm = oLicense.ValidateLicense(Product.ngEPM)
+                                                 oLicense.ProcessValidateID(bEpm)
+                                                 bScanning = oLicense.ValidateLicense(Product.ngICSRemoteScanning)
+                                                 oLicense.ProcessValidateID(bScanning)
+                                             End Sub)
+                Assert.False(bEpm)
+                Assert.False(bScanning)
+                Assert.Equal({"There is no license for product " & CInt(Product.ngEPM) & ".", "The license for Doc Mgmt Remote Scanning Server is not valid."}, shown)
+            Finally
+                session.Exec("DELETE FROM license_mstr WHERE product_id = 'ICSRS'")
+            End Try
+        End Using
+    End Sub
 
-        Dim bValid As Boolean = oLicense.ValidateLicense(Product.ngEPM)
-        oLicense.ProcessValidateID(bValid)
-
-        Assert.False(bValid)
-        Assert.False(oLicense.Definitions.Products(Product.ngEPM).ValidLicense)
-        ' A silent session logs the reason (one event) instead of showing it.
-        Assert.Contains("<event><datetime>", File.ReadAllText(sLog))
+    ' A workstation recorded against a limit (license_detail) is added and removed; while the product's licence is
+    ' refused, the recorded ID does not pass ValidateID.
+    <Fact>
+    Public Sub LicenseDetail_IsRecordedAndRemovedAndPassesNoCheckWithoutALicence()
+        Using session As New EpmSession(93506, "9356", "93506")
+            Dim oLicense As New ZENREROLicense(session.Misc, session.Odbc)
+            Dim count = Function() session.Local.ExecuteScalar("SELECT count(*) FROM license_detail WHERE detail_id = 'EPMCORE-T35'")
+            Dim bValid As Boolean = True
+            Try
+                Assert.True(oLicense.AddLicenseDetail(Product.ngICSRemoteScanning, Limit.ngICSRemoteScanningWorkstation, "EPMCORE-T35"))
+                Assert.Equal(1D, count())
+                EpmSession.Shown(Sub() bValid = oLicense.ValidateID(Product.ngICSRemoteScanning, Limit.ngICSRemoteScanningWorkstation, "EPMCORE-T35"))
+                Assert.False(bValid)
+                Assert.True(oLicense.DeleteLicenseDetail(Product.ngICSRemoteScanning, Limit.ngICSRemoteScanningWorkstation, "EPMCORE-T35"))
+                Assert.Equal(0D, count())
+            Finally
+                session.Exec("DELETE FROM license_detail WHERE detail_id = 'EPMCORE-T35'")
+            End Try
+        End Using
     End Sub
 
     <Fact>
