@@ -26,6 +26,8 @@ for proj in $(dotnet sln Enterprise.sln list | grep '^tests/' | tr '\\' '/'); do
     [ $rc -ne 0 ] && { [ $rc -eq 124 ] || [ $rc -eq 137 ] || grep -q "Could not open display" "TestResults/$name.log"; } || break
   done
   [ $rc -eq 0 ] || status=1
+  # An assembly cut off before it wrote its results counts as one failure.
+  [ $rc -eq 0 ] || [ -s "TestResults/$name.xml" ] || echo "$name" >> TestResults/unfinished.txt
 done
 # The engine's own NUnit tests (part 064), with the NUnit console runner; three tests that need what is not here
 # (a file not in the repository, Windows paths, a logger the library makes optional) are left out by the filter.
@@ -43,6 +45,9 @@ for x in glob.glob("TestResults/*.xml"):
         p += int(root.get("passed", 0)); f += int(root.get("failed", 0))
     for a in root.iter("assembly"):
         p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
+import os
+if os.path.exists("TestResults/unfinished.txt"):
+    f += len(open("TestResults/unfinished.txt").read().split())
 print(f"{p} passed, {f} failed")
 PY
 [ -n "$sqlserver" ] && kill $sqlserver
