@@ -38,7 +38,7 @@ CREATE TABLE IF NOT EXISTS general_defaults (
 );
 
 CREATE TABLE IF NOT EXISTS todo_categ_list (
-    categ_id   integer      NOT NULL PRIMARY KEY,
+    categ_id   uuid         NOT NULL PRIMARY KEY,
     categ_name varchar(100) NOT NULL
 );
 

@@ -735,9 +735,9 @@ namespace GalraNo.Dialogs
                                 var collectiveWidth = searchResults.Columns.Cast<DataGridViewColumn>().Where(col => col.Visible).Select(col => col.Width).Sum();
                                 // When the columns don't cover the grid, setting Fill and then
                                 // None stretches the last column to the remaining width once and
-                                // then freezes it, so the user can still resize it afterwards. If
-                                // there is no visible column, resizedColumn is null at this point.
-                                if (collectiveWidth < searchResults.Width)
+                                // then freezes it, so the user can still resize it afterwards.
+                                // Mono's GetLastColumn finds no column, so there is none to stretch.
+                                if (resizedColumn != null && collectiveWidth < searchResults.Width)
                                 {
                                     resizedColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
                                     resizedColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.None;

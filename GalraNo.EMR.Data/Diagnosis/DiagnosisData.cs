@@ -125,7 +125,7 @@ namespace GalraNo.EMR.Data.Diagnosis
         string RecordedElsewhereSource { get; set; }
         int? ResolvedBy { get; set; }
         string ResolvedReason { get; set; }
-        int DeleteIndicator { get; set; }
+        string DeleteIndicator { get; set; }
         int CreatedBy { get; set; }
         DateTime CreateTimestamp { get; set; }
         int CreateTimestampTimeZone { get; set; }
@@ -158,7 +158,7 @@ namespace GalraNo.EMR.Data.Diagnosis
         public string RecordedElsewhereSource { get; set; }
         public int? ResolvedBy { get; set; }
         public string ResolvedReason { get; set; }
-        public int DeleteIndicator { get; set; }
+        public string DeleteIndicator { get; set; }
         public int CreatedBy { get; set; }
         public DateTime CreateTimestamp { get; set; }
         public int CreateTimestampTimeZone { get; set; }

@@ -22,7 +22,7 @@ namespace GalraNo.EMR.Data.Diagnosis
     public class SnomedDataAccess : DiagnosisDbBase, ISnomedDataAccess
     {
         private const string C_COLUMNS = "uniq_id, person_id, enterprise_id, practice_id, provider_id, location_id, concept_id, description, "
-            + "fully_specified_name, date_onset, date_resolved, last_addressed, chronic_ind, secondary_condition_ind, clinical_status_id, problem_status_id, "
+            + "fully_specified_name, onset_date, resolved_date, last_addressed, chronic_ind, secondary_condition_ind, clinical_status_id, problem_status_id, "
             + "side_id, site, recorded_elsewhere_ind, recorded_elsewhere_source, resolved_by, resolved_reason, delete_ind, created_by, create_timestamp, "
             + "modified_by, modify_timestamp";
 
@@ -33,8 +33,8 @@ namespace GalraNo.EMR.Data.Diagnosis
                 new SmartParam("@uniq_id", c.Id), new SmartParam("@person_id", new Guid(c.PersonId)), new SmartParam("@enterprise_id", c.EnterpriseId),
                 new SmartParam("@practice_id", c.PracticeId), new SmartParam("@provider_id", c.ProviderId), new SmartParam("@location_id", c.LocationId),
                 new SmartParam("@concept_id", c.ConceptId), new SmartParam("@description", c.Description),
-                new SmartParam("@fully_specified_name", c.FullySpecifiedName), new SmartParam("@date_onset", c.DateOnset),
-                new SmartParam("@date_resolved", c.DateResolved), new SmartParam("@last_addressed", c.LastAddressed),
+                new SmartParam("@fully_specified_name", c.FullySpecifiedName), new SmartParam("@onset_date", c.DateOnset),
+                new SmartParam("@resolved_date", c.DateResolved), new SmartParam("@last_addressed", c.LastAddressed),
                 new SmartParam("@chronic_ind", c.ChronicIndicator), new SmartParam("@secondary_condition_ind", c.SecondaryConditionIndicator),
                 new SmartParam("@clinical_status_id", c.ClinicalStatusId), new SmartParam("@problem_status_id", c.ProblemStatusId),
                 new SmartParam("@side_id", c.SideId), new SmartParam("@site", c.Site), new SmartParam("@recorded_elsewhere_ind", c.RecordedElsewhereIndicator),
@@ -53,30 +53,30 @@ namespace GalraNo.EMR.Data.Diagnosis
             if (concept.Id == Guid.Empty)
                 concept.Id = Guid.NewGuid();
             return Execute("INSERT INTO patient_problems (" + C_COLUMNS + ") VALUES (@uniq_id, @person_id, @enterprise_id, @practice_id, @provider_id, "
-                + "@location_id, @concept_id, @description, @fully_specified_name, @date_onset, @date_resolved, @last_addressed, @chronic_ind, "
+                + "@location_id, @concept_id, @description, @fully_specified_name, @onset_date, @resolved_date, @last_addressed, @chronic_ind, "
                 + "@secondary_condition_ind, @clinical_status_id, @problem_status_id, @side_id, @site, @recorded_elsewhere_ind, @recorded_elsewhere_source, "
-                + "NULL, NULL, 0, @user_id, CURRENT_TIMESTAMP, @user_id, CURRENT_TIMESTAMP)", Params(concept));
+                + "NULL, NULL, 'N', @user_id, CURRENT_TIMESTAMP, @user_id, CURRENT_TIMESTAMP)", Params(concept));
         }
 
         public int DeleteSnomedConcept(ISnomedData concept)
         {
             History(concept.Id);
-            return Execute("UPDATE patient_problems SET delete_ind = 1, modified_by = @user_id, modify_timestamp = CURRENT_TIMESTAMP WHERE uniq_id = @uniq_id",
+            return Execute("UPDATE patient_problems SET delete_ind = 'Y', modified_by = @user_id, modify_timestamp = CURRENT_TIMESTAMP WHERE uniq_id = @uniq_id",
                 new SmartParam("@user_id", concept.ModifiedBy), new SmartParam("@uniq_id", concept.Id));
         }
 
         public int ResolveSnomedConcept(Guid snomedDataId, int userId, string reason)
         {
             History(snomedDataId);
-            return Execute("UPDATE patient_problems SET date_resolved = @date_resolved, resolved_by = @user_id, resolved_reason = @reason, modified_by = @user_id2, "
-                + "modify_timestamp = CURRENT_TIMESTAMP WHERE uniq_id = @uniq_id", new SmartParam("@date_resolved", DateTime.Today.ToString("yyyyMMdd")),
+            return Execute("UPDATE patient_problems SET resolved_date = @resolved_date, resolved_by = @user_id, resolved_reason = @reason, modified_by = @user_id2, "
+                + "modify_timestamp = CURRENT_TIMESTAMP WHERE uniq_id = @uniq_id", new SmartParam("@resolved_date", DateTime.Today.ToString("yyyyMMdd")),
                 new SmartParam("@user_id", userId), new SmartParam("@reason", reason), new SmartParam("@user_id2", userId), new SmartParam("@uniq_id", snomedDataId));
         }
 
         public int UpdateSnomedConcept(ISnomedData concept)
         {
             History(concept.Id);
-            return Execute("UPDATE patient_problems SET description = @description, date_onset = @date_onset, date_resolved = @date_resolved, "
+            return Execute("UPDATE patient_problems SET description = @description, onset_date = @onset_date, resolved_date = @resolved_date, "
                 + "last_addressed = @last_addressed, chronic_ind = @chronic_ind, secondary_condition_ind = @secondary_condition_ind, "
                 + "clinical_status_id = @clinical_status_id, problem_status_id = @problem_status_id, side_id = @side_id, site = @site, "
                 + "modified_by = @user_id, modify_timestamp = CURRENT_TIMESTAMP WHERE uniq_id = @uniq_id AND person_id = @person_id", Params(concept));
@@ -113,7 +113,7 @@ namespace GalraNo.EMR.Data.Diagnosis
         public List<ISnomedData> LoadPatientProblems(string personId, int userId, string enterpriseId, bool enterpriseChart, string practiceId)
         {
             return Load("SELECT " + C_COLUMNS + " FROM patient_problems WHERE person_id = @person_id AND enterprise_id = @enterprise_id "
-                + "AND (@enterprise_chart = 'Y' OR practice_id = @practice_id) AND delete_ind = 0 ORDER BY create_timestamp",
+                + "AND (@enterprise_chart = 'Y' OR practice_id = @practice_id) AND delete_ind = 'N' ORDER BY create_timestamp",
                 new SmartParam("@person_id", new Guid(personId)), new SmartParam("@enterprise_id", enterpriseId),
                 new SmartParam("@enterprise_chart", enterpriseChart ? "Y" : "N"), new SmartParam("@practice_id", practiceId));
         }
@@ -150,8 +150,8 @@ namespace GalraNo.EMR.Data.Diagnosis
             d.ConceptId = row["concept_id"].GetString();
             d.Description = row["description"].GetString();
             d.FullySpecifiedName = row["fully_specified_name"].GetString();
-            d.DateOnset = row["date_onset"].GetString();
-            d.DateResolved = row["date_resolved"].GetString();
+            d.DateOnset = row["onset_date"].GetString();
+            d.DateResolved = row["resolved_date"].GetString();
             d.LastAddressed = row["last_addressed"].GetString();
             d.ChronicIndicator = row["chronic_ind"].GetString();
             d.SecondaryConditionIndicator = row["secondary_condition_ind"].GetString();
@@ -163,7 +163,7 @@ namespace GalraNo.EMR.Data.Diagnosis
             d.RecordedElsewhereSource = row["recorded_elsewhere_source"].GetString();
             d.ResolvedBy = row["resolved_by"].GetNullableInt32();
             d.ResolvedReason = row["resolved_reason"].GetString();
-            d.DeleteIndicator = row["delete_ind"].GetInt32Safe();
+            d.DeleteIndicator = row["delete_ind"].GetString();
             d.CreatedBy = row["created_by"].GetInt32Safe();
             d.ModifiedBy = row["modified_by"].GetInt32Safe();
         }

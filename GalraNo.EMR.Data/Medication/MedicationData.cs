@@ -33,7 +33,8 @@ namespace GalraNo.EMR.Data.Medication
         public int GCN_SeqNo { get; set; }
         public string RenewParentId { get; set; }
         public string SupervisingProviderID { get; set; }
-        public PrescriptionData PrescribeData { get; set; }
+        /// <summary>The prescription; a new medication starts with an empty one, which its callers fill.</summary>
+        public PrescriptionData PrescribeData { get; set; } = new PrescriptionData();
         /// <summary>The findings of the last drug-utilisation review of this prescription.</summary>
         public List<GalraNo.EMR.Data.Medication.DrugInteraction.DrugInteractionProblem> DrugInteractionList { get; set; }
         public string DurAuditId { get; set; }
@@ -59,7 +60,8 @@ namespace GalraNo.EMR.Data.Medication
         public string DateLastRefilled { get; set; }
         public string OrgRefills { get; set; }
         public string RefillsRemaining { get; set; }
-        public string FormuStatus { get; set; }
+        /// <summary>The formulary status; none (empty) until a formulary check sets it, as the audit trails read it.</summary>
+        public string FormuStatus { get; set; } = string.Empty;
         public string FormularyId { get; set; }
         public string FormuOverrideCode { get; set; }
         public string FormuOverrideText { get; set; }

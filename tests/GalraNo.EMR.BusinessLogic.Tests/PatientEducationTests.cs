@@ -1,13 +1,20 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Windows.Forms;
+using GalraNo.Data;
+using GalraNo.EMR.Cache;
+using GalraNo.EMR.Dialogs.Tests;
 using GalraNo.EMR.Data;
 using GalraNo.EMR.PatientEducation;
 using Xunit;
 
 namespace GalraNo.EMR.BusinessLogic.Tests
 {
-    /// <summary>Part 108's business layer (behind its licence check): handout search, handouts saved in an encounter.</summary>
+    /// <summary>
+    /// Part 108's business layer (behind its licence check): handout search, handouts saved in an encounter and audited
+    /// (UseNgAudit answers that the EMR audit is in use).
+    /// </summary>
     public class PatientEducationTests
     {
         public PatientEducationTests()
@@ -42,6 +49,25 @@ namespace GalraNo.EMR.BusinessLogic.Tests
             Assert.Equal(File.ReadAllText(source), File.ReadAllText(opened));
             Assert.True(PatientEducationDbHelper.Instance.DoesPatientDocExistsInEncounter(encounter, Database.HandoutId.ToString()));
             Assert.False(PatientEducationDbHelper.Instance.DoesPatientDocExistsInEncounter(Guid.NewGuid().ToString(), Database.HandoutId.ToString()));
+        }
+
+        [Fact]
+        public void AHandoutSavedToTheEncounterIsAuditedForThePatient()
+        {
+            string source = Path.Combine(Path.Combine(Database.ServerPath, "content"), Database.HandoutFile);
+            CurrentEnv.person_id = Database.PersonId.ToString();
+            CurrentEnv.provider_id = Database.ProviderId.ToString();
+            CurrentEnv.PatientInfo = new LegacyStructs.PATINFO { person_id = CurrentEnv.person_id, patient_name = "Pat Education" };
+            using (var db = Database.Open())
+                db.ExecuteNonQuery("DELETE FROM audit_event WHERE person_id = @p", new SmartParam("@p", Database.PersonId));
+            ModalDialog.OnShown("SaveAsForm", form => ((Form)form).AcceptButton.PerformClick());
+
+            var save = new SaveAsForm(Guid.NewGuid().ToString(), "Asthma sheet", Database.HandoutId.ToString(), source);
+
+            Assert.Equal(DialogResult.OK, save.ShowDialog());
+            using (var db = Database.Open())
+                Assert.Equal("Saved", db.ExecuteSmartValue("SELECT event_name FROM audit_event WHERE person_id = @p AND details LIKE '%Asthma sheet%'",
+                    new SmartParam("@p", Database.PersonId)).GetString());
         }
 
         [Fact]

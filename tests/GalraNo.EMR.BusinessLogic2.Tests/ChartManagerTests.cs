@@ -39,6 +39,26 @@ namespace GalraNo.EMR.BusinessLogic2.Tests
         }
 
         [Fact]
+        public void RemovedAllergyIsDeletedWithItsChartEventAndAudit()
+        {
+            Guid enc = Guid.NewGuid(), allergy = Guid.NewGuid();
+            Database.Exec("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_timestamp, lock_ind, enc_nbr) VALUES (@enc, @e, @p, @person, CURRENT_TIMESTAMP, 'N', 19502)",
+                new SmartParam("@enc", enc), new SmartParam("@e", Database.Enterprise), new SmartParam("@p", Database.Practice), new SmartParam("@person", Database.PersonId));
+            Database.Exec("INSERT INTO patient_allergy (uniq_id, person_id, enterprise_id, practice_id, enc_id, allergy_id, description, delete_ind, created_by, create_timestamp) "
+                + "VALUES (@id, @person, @e, @p, @enc, '1950', 'Penicillins', 'N', 1951, CURRENT_TIMESTAMP)",
+                new SmartParam("@id", allergy), new SmartParam("@person", Database.PersonId), new SmartParam("@e", Database.Enterprise),
+                new SmartParam("@p", Database.Practice), new SmartParam("@enc", enc));
+
+            new AllergyManager().RemoveAllergy(allergy, Database.Enterprise, Database.Practice, Database.PersonId.ToString(), Database.User.ToString(), "Entered in error");
+
+            Assert.Equal(0, Database.Count("SELECT COUNT(*) FROM patient_allergy WHERE uniq_id = @id AND delete_ind = 'N'", new SmartParam("@id", allergy)));
+            Assert.Equal(1, Database.Count("SELECT COUNT(*) FROM sig_events WHERE source_id = @person AND sig_msg LIKE @m",
+                new SmartParam("@person", Database.PersonId), new SmartParam("@m", "Patient Allergy Deleted - Allergy ID: " + allergy + "%")));
+            Assert.Equal(1, Database.Count("SELECT COUNT(*) FROM audit_event WHERE event_name = 'AllergyRemoved' AND details LIKE @d",
+                new SmartParam("@d", "%" + allergy + "%")));
+        }
+
+        [Fact]
         public void AddedDiagnosisIsInTheCurrentPatientsList()
         {
             CurrentEnv.person_id = Database.PersonId.ToString();

@@ -93,18 +93,17 @@ namespace GalraNo.EMR.BusinessLogic2.Tests
         }
 
         [Fact]
-        public void DeleteFromInterfaceRemovesTheMedicationAndMarksItForExport()
+        public void DeleteFromInterfaceRemovesTheMedicationMarksItForExportAndAuditsIt()
         {
             Guid id = Database.AddMedication(Database.ProviderId, false);
-            // The removal audit asks the native security library (NGEMRSecurity.dll) whether it is in use; without
-            // it (under Mono) the call ends in the audit error after the medication is deleted.
-            Exception ex = Record.Exception(() => new MedicationManager().DeleteMedicationFromExternalInterface(Load(id), Database.Enterprise, Database.Practice,
-                Database.PersonId.ToString(), Database.ProviderId.ToString(), User));
+
+            new MedicationManager().DeleteMedicationFromExternalInterface(Load(id), Database.Enterprise, Database.Practice,
+                Database.PersonId.ToString(), Database.ProviderId.ToString(), User);
 
             Assert.Null(Load(id));
             Assert.Equal(1, Database.Count("SELECT COUNT(*) FROM deleted_med_export WHERE medication_id = @id", new SmartParam("@id", id)));
-            if (ex != null)
-                Assert.StartsWith("Error: Failed to log chart access audit event: 'MedicationRemoved'", ex.Message);
+            Assert.Equal(1, Database.Count("SELECT COUNT(*) FROM audit_event WHERE event_name = 'MedicationRemoved' AND details LIKE @d",
+                new SmartParam("@d", "%" + id + "%")));
         }
 
         [Fact]

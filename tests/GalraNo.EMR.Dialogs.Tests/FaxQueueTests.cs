@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using GalraNo.Data;
 using GalraNo.Dialogs.Fax;
 using Xunit;
@@ -83,6 +84,40 @@ namespace GalraNo.EMR.Dialogs.Tests
             string job = SendSilent(NewFax(), "first line\r\nsecond line");
 
             Assert.Contains("FaxComments=first line second line\r\n", job);
+        }
+
+        [Fact]
+        public void TheStatusDialogListsTheFaxWithItsIconAndKeepsTheRangeItWasClosedWith()
+        {
+            FaxDialog fax = NewFax();
+            string id = Guid.NewGuid().ToString().ToUpper();
+            using (var db = Database.Open())
+            {
+                // A fax of the user's as the fax server leaves it, stamped when it last changed.
+                db.ExecuteNonQuery("INSERT INTO fax_result (fax_result_id, practice_id, user_id, to_name, to_fax, fax_status, doc_type, modify_timestamp) "
+                    + "VALUES (@id, @p, @u, 'Dr. Receiver', '5551234567', 1, 'Document', CURRENT_TIMESTAMP)",
+                    new SmartParam("@id", id), new SmartParam("@p", Database.Practice), new SmartParam("@u", Database.User));
+                db.ExecuteNonQuery("DELETE FROM user_pref WHERE user_id = @u AND item_name LIKE 'FAX_STATUS%'", new SmartParam("@u", Database.User));
+            }
+            ListViewItem listed = null;
+            int icons = 0;
+            ModalDialog.OnShown("StatusDialog", dialog =>
+            {
+                ((NumericUpDown)dialog.Controls.Find("updDays", true)[0]).Value = 3;
+                ((Button)dialog.Controls.Find("cmdSearch", true)[0]).PerformClick();
+                var list = (ListView)dialog.Controls.Find("lvResults", true)[0];
+                listed = list.Items.Cast<ListViewItem>().FirstOrDefault(i => i.SubItems[1].Text == id);
+                icons = list.SmallImageList.Images.Count;
+                dialog.Close();
+            });
+
+            fax.ShowFaxStatusDialog(enumFaxType.Document);
+
+            Assert.Equal(3, icons);
+            Assert.Equal(0, listed.ImageIndex);
+            using (var db = Database.Open())
+                Assert.Equal("3|1|DAY", db.ExecuteSmartValue("SELECT item_value FROM user_pref WHERE user_id = @u AND practice_id = @p AND item_name = 'FAX_STATUS_DATE_RANGE'",
+                    new SmartParam("@u", Database.User), new SmartParam("@p", Database.Practice)).GetString());
         }
     }
 }

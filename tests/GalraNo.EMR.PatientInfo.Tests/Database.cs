@@ -1,4 +1,8 @@
 using System;
+using System.Diagnostics;
+using System.IO;
+using System.Net.Sockets;
+using System.Threading;
 using GalraNo.Core;
 using GalraNo.Data;
 using GalraNo.EMR.Cache;
@@ -18,6 +22,12 @@ namespace GalraNo.EMR.PatientInfo.Tests
         private static readonly object s_Lock = new object();
         private static bool s_Ready;
 
+        public static int Count(string sql, params SmartParam[] pars)
+        {
+            using (var db = Open())
+                return db.ExecuteSmartValue(sql, pars).GetInt32();
+        }
+
         public static DatabaseClient Open()
         {
             return new DatabaseClient(InstanceMgr.ProcessInstance);
@@ -32,13 +42,62 @@ namespace GalraNo.EMR.PatientInfo.Tests
                 CurrentEnv.user_id = User;
                 CurrentEnv.bSuffixPrefixEnabled = false;
                 if (s_Ready)
-                    return;
+                {
+                    // The banner's EPM database component (170) points the process instance at the EPM database; the
+                    // other tests read the local one directly again.
+                    using (new DatabaseClient(InstanceMgr.ProcessInstance, "Interface58UD2", "testuser", "<password>"))
+                        return;
+                }
                 var instance = new InstanceMgr("GalraNo.EMR.PatientInfo.Tests");
                 InstanceMgr.InitializeProcessInstance(instance);
-                using (new DatabaseClient(instance, "Interface58UD2", "testuser", "<password>"))
+                using (var db = new DatabaseClient(instance, "Interface58UD2", "testuser", "<password>"))
                 {
+                    // The signed-in user of the enterprise.
+                    db.ExecuteNonQuery("DELETE FROM user_mstr WHERE user_id = @u", new SmartParam("@u", int.Parse(User)));
+                    db.ExecuteNonQuery("INSERT INTO user_mstr (user_id, login_id, enterprise_id, last_name, first_name, mi, privacy_level, delete_ind) "
+                        + "VALUES (@u, 'banner9009', @e, 'User', 'Banner', '', 0, 'N')", new SmartParam("@u", int.Parse(User)), new SmartParam("@e", Enterprise));
                 }
                 s_Ready = true;
+            }
+        }
+
+        /// <summary>
+        /// The workstation as an installation has it: NGConfig.INI in the Windows folder (WINDIR) naming the EPM database
+        /// (the DSN NGProd on the SQL Server stand-in, started here when it is not running), which the banner's patient
+        /// picture opens through the EPM database component (170).
+        /// </summary>
+        public static void Workstation()
+        {
+            if (!Listening())
+            {
+                // Its output is not the test run's (a server left holding the run's output would keep it open).
+                var server = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServer.exe") + "\" 1433")
+                    { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true });
+                EventHandler stop = (s, e) => { if (!server.HasExited) server.Kill(); };
+                AppDomain.CurrentDomain.DomainUnload += stop;
+                AppDomain.CurrentDomain.ProcessExit += stop;
+                for (int i = 0; i < 100 && !Listening(); i++)
+                    Thread.Sleep(100);
+            }
+            string windows = Path.Combine(Path.GetTempPath(), "GalraNo.EMR.PatientInfo.Tests.Windows");
+            Directory.CreateDirectory(windows);
+            File.WriteAllText(Path.Combine(windows, "NGConfig.INI"), "[Data Sources]\r\nSource1=NGProd\r\n[NGProd]\r\nUID=testuser\r\nPWD=<password>\r\n");
+            Environment.SetEnvironmentVariable("WINDIR", windows);
+        }
+
+        private static bool Listening()
+        {
+            try
+            {
+                using (var c = new TcpClient())
+                {
+                    c.Connect("127.0.0.1", 1433);
+                    return true;
+                }
+            }
+            catch (SocketException)
+            {
+                return false;
             }
         }
 
@@ -78,6 +137,37 @@ namespace GalraNo.EMR.PatientInfo.Tests
             {
                 db.ExecuteNonQuery("INSERT INTO person_relationship (person_id, related_person_id, relation_code, delete_ind) VALUES (@id, @rel, @code, 'N')",
                     new SmartParam("@id", relative.ToString()), new SmartParam("@rel", patient.ToString()), new SmartParam("@code", code));
+            }
+        }
+
+        /// <summary>
+        /// The patient's chart as the banner's hovers list it: an encounter with an unresolved allergy and a diagnosis (its
+        /// ICD-9 code named in icd9cm_code_mstr), a resolved allergy, and an active problem (its rows and audit entries removed
+        /// first).
+        /// </summary>
+        public static void Chart(Guid patient)
+        {
+            Guid enc = Guid.NewGuid();
+            using (var db = Open())
+            {
+                foreach (string table in new[] { "patient_allergy", "patient_problems", "patient_diagnosis", "patient_encounter", "audit_event" })
+                    db.ExecuteNonQuery("DELETE FROM " + table + " WHERE person_id = @id", new SmartParam("@id", patient));
+                db.ExecuteNonQuery("DELETE FROM allergy_mstr WHERE allergy_id IN ('90901', '90902')");
+                db.ExecuteNonQuery("INSERT INTO allergy_mstr (allergy_id, allergy_type_id, description) VALUES ('90901', 1, 'Penicillin'), ('90902', 1, 'Latex')");
+                db.ExecuteNonQuery("DELETE FROM icd9cm_code_mstr WHERE icd9cm_code_id = '401.9'");
+                db.ExecuteNonQuery("INSERT INTO icd9cm_code_mstr (icd9cm_code_id, description) VALUES ('401.9', 'Essential hypertension')");
+                db.ExecuteNonQuery("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_timestamp, enc_timestamp_tz) VALUES (@enc, @e, @p, @id, CURRENT_TIMESTAMP, 0)",
+                    new SmartParam("@enc", enc), new SmartParam("@e", Enterprise), new SmartParam("@p", Practice), new SmartParam("@id", patient));
+                foreach (var allergy in new[] { new[] { "90901", "Hives", "" }, new[] { "90902", "Rash", "20200101" } })
+                    db.ExecuteNonQuery("INSERT INTO patient_allergy (uniq_id, person_id, enterprise_id, practice_id, enc_id, allergy_id, allergy_type_id, rxn_desc, date_resolved) "
+                        + "VALUES (@uid, @id, @e, @p, @enc, @allergy, 1, @rxn, @resolved)", new SmartParam("@uid", Guid.NewGuid()), new SmartParam("@id", patient),
+                        new SmartParam("@e", Enterprise), new SmartParam("@p", Practice), new SmartParam("@enc", enc), new SmartParam("@allergy", allergy[0]),
+                        new SmartParam("@rxn", allergy[1]), new SmartParam("@resolved", allergy[2]));
+                db.ExecuteNonQuery("INSERT INTO patient_problems (uniq_id, person_id, enterprise_id, practice_id, description, onset_date) VALUES (@uid, @id, @e, @p, 'Asthma', '20190315')",
+                    new SmartParam("@uid", Guid.NewGuid()), new SmartParam("@id", patient), new SmartParam("@e", Enterprise), new SmartParam("@p", Practice));
+                db.ExecuteNonQuery("INSERT INTO patient_diagnosis (uniq_id, person_id, enterprise_id, practice_id, enc_id, icd9cm_code_id) VALUES (@uid, @id, @e, @p, @enc, '401.9')",
+                    new SmartParam("@uid", Guid.NewGuid()), new SmartParam("@id", patient), new SmartParam("@e", Enterprise), new SmartParam("@p", Practice),
+                    new SmartParam("@enc", enc));
             }
         }
 

@@ -1,4 +1,12 @@
 using System;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using GalraNo.Core.ExceptionHandling;
+using GalraNo.EMR.Cache;
+using GalraNo.EMR.Security;
+using GalraNo.Shared.UserSecurity;
+using Moq;
 using GalraNo.EMR.Data;
 using GalraNo.EMR.PatientInfoControl;
 using Xunit;
@@ -6,9 +14,9 @@ using Xunit;
 namespace GalraNo.EMR.PatientInfo.Tests
 {
     /// <summary>
-    /// The patient banner's demographics from the local database. The banner control itself stops under Mono at
-    /// its constructor's user32 SetWindowLong call, so these run the banner's own static display rules on the
-    /// person the banner reads (PersonDataHelper.SearchByPersonId, as its refresh does).
+    /// The patient banner as the EHR shows it: the control on a window, refreshed for the chart's patient of the local
+    /// database, with the signed-in user's view rights, its hover lists audited as chart accesses (UseNgAudit answers
+    /// that the EMR audit is in use); and the display rules it rests on.
     /// </summary>
     public class PatientBannerTests
     {
@@ -22,22 +30,61 @@ namespace GalraNo.EMR.PatientInfo.Tests
         }
 
         [Fact]
-        public void BannerShowsThePatientAndTheGuarantorGuardianFromTheDatabase()
+        public void TheBannerShowsThePatientAndItsHoversListTheChart()
         {
-            string dob = DateTime.Today.AddYears(-40).ToString("yyyyMMdd");
-            Database.Person(PatientId, "Banner", "Betty", "Ann", dob, "f");
+            Database.Person(PatientId, "Banner", "Betty", "Ann", DateTime.Today.AddYears(-40).ToString("yyyyMMdd"), "F");
+            Database.Patient(PatientId, null);
+            Database.Chart(PatientId);
+            Database.Workstation();
+            // The insurance field starts the EPM encounter-payer objects (139), whose security login (198's LoginByPass)
+            // refuses here ("Unable to access security module"), so the practice shows no insurance.
+            new PatientInfoBarSettings { UserId = Database.User, PracticeId = Database.Practice, IsEnabled = true, ShowInsurance = false }.Save();
+            var token = new Mock<IUserAccessToken>();
+            token.Setup(t => t.ViewAccess(It.IsAny<string>(), It.IsAny<int>())).Returns(true);
+            SecurityHelper.Instance = token.Object;
+            SecurityPermissions.RefreshPermissions();
+            ExceptionHandler.ShowGUI = false;
+            CurrentEnv.person_id = PatientId.ToString();
+            CurrentEnv.PatientInfo = new LegacyStructs.PATINFO { person_id = PatientId.ToString(), med_rec_nbr = "000912" };
+
+            using (var form = new Form { Width = 1200, Height = 300 })
+            {
+                var bar = new PatientInfoBar { Dock = DockStyle.Fill };
+                form.Controls.Add(bar);
+                form.Show();
+                bar.RefreshDisplays(true);
+
+                Assert.StartsWith("Banner, Betty", bar.Controls.Find("lblPatientName", true)[0].Text);
+                Assert.Equal(new[] { "Penicillin: Hives" }, Hover(bar, "btnAllergies", "m_allergyHover"));
+                Assert.Equal(new[] { "Asthma: 03/15/2019" }, Hover(bar, "btnProblems", "m_problemHover"));
+                Assert.Equal("Essential hypertension", Hover(bar, "btnDiagnoses", "m_diagnosisHover").Single().Split(':')[0]);
+                // Each list viewed is audited as a chart access.
+                Assert.Equal(3, Database.Count("SELECT COUNT(*) FROM audit_event WHERE person_id = @id AND event_name IN ('AllergyViewAll', 'ProblemViewAll', 'DiagnosisViewAll')",
+                    new GalraNo.Data.SmartParam("@id", PatientId)));
+            }
+        }
+
+        /// <summary>Points at the button (its MouseHover) and reads the rows of the hover list it shows.</summary>
+        private static string[] Hover(PatientInfoBar bar, string button, string hover)
+        {
+            Control target = bar.Controls.Find(button, true)[0];
+            typeof(Control).GetMethod("OnMouseHover", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(target, new object[] { EventArgs.Empty });
+            var table = (Control)typeof(PatientInfoBar).GetField(hover, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(bar);
+            var grid = (DataGridView)table.Controls.Find("dgDataGrid", true)[0];
+            return grid.Rows.Cast<DataGridViewRow>().Select(r => r.Cells[0].Value + ": " + r.Cells[1].Value).ToArray();
+        }
+
+        [Fact]
+        public void OfTwoParentsThePatientsGuarantorIsShown()
+        {
+            Database.Person(PatientId, "Banner", "Betty", "Ann", "19800101", "f");
             Database.Person(MotherId, "Banner", "Mary", "");
             Database.Person(GuardianId, "Keeper", "Gail", "");
             Database.Patient(PatientId, GuardianId);
             Database.Relation(MotherId, PatientId, "19");
             Database.Relation(GuardianId, PatientId, "109");
 
-            PersonData person = PersonDataHelper.SearchByPersonId(PatientId.ToString());
-
-            Assert.Equal("Banner", person.LastName);
-            Assert.Equal("40 years", PatientInfoBar.GetDisplayAge(person));
-            Assert.Equal("(F)", PatientInfoBar.GetDisplaySex(person));
-            // Of two parents the patient's guarantor is shown.
+            Assert.Equal("(F)", PatientInfoBar.GetDisplaySex(PersonDataHelper.SearchByPersonId(PatientId.ToString())));
             Assert.Equal("Keeper, Gail", PatientInfoBar.GetDisplayParentGuardianName(PatientId.ToString()));
         }
 

@@ -96,6 +96,71 @@ namespace GalraNo.EMR.Tests
         }
     }
 
+    /// <summary>The practice's task categories, workgroups and delegates as the task list reads them (248).</summary>
+    [Collection("Database")]
+    public class TaskSetupTests
+    {
+        private const int Workgroup = 92101;
+
+        public TaskSetupTests()
+        {
+            Database.Ready();
+        }
+
+        [Fact]
+        public void AnAddedCategoryIsListedUntilDeleted()
+        {
+            var dal = new TaskCategoryDataAccess();
+            var category = new TaskCategory { UniqueId = Guid.NewGuid(), Name = "Refills " + Guid.NewGuid().ToString("N").Substring(0, 8) };
+            dal.Add(category);
+
+            Assert.Contains(dal.GetCategories(), c => c.UniqueId == category.UniqueId && c.Name == category.Name);
+            dal.Delete(category.UniqueId);
+            Assert.DoesNotContain(dal.GetCategories(), c => c.UniqueId == category.UniqueId);
+        }
+
+        [Fact]
+        public void AWorkgroupIsListedWithItsUsers()
+        {
+            using (DatabaseClient db = Database.Open())
+            {
+                db.ExecuteNonQuery("DELETE FROM task_workgroup_user_xref WHERE workgroup_id = @g", new SmartParam("@g", Workgroup));
+                db.ExecuteNonQuery("DELETE FROM task_workgroup_mstr WHERE workgroup_id = @g", new SmartParam("@g", Workgroup));
+            }
+            var dal = new TaskWorkgroupDataAccess(Database.Enterprise, Database.Practice, Database.Creator.ToString());
+            dal.Add(new TaskWorkgroup { GroupId = Workgroup, Name = "Front desk", Description = "Check-in staff", GroupType = TaskWorkgroupType.EHR });
+            dal.AddWorkgroupUserXRef(Workgroup, Database.Recipient);
+
+            TaskWorkgroup group = dal.GetWorkgroups(false).Single(g => g.GroupId == Workgroup);
+
+            Assert.Equal("Front desk", group.Name);
+            Assert.Equal(TaskWorkgroupType.EHR, group.GroupType);
+            Assert.Equal(Database.Recipient, group.Users.Single().UserId);
+        }
+
+        [Fact]
+        public void TheUsersWhoDelegatedTheirTasksAreListedWithTheirOfficeStatus()
+        {
+            using (DatabaseClient db = Database.Open())
+            {
+                db.ExecuteNonQuery("DELETE FROM workflow_user_delegates WHERE practice_id = @p", new SmartParam("@p", Database.Practice));
+                db.ExecuteNonQuery("DELETE FROM sched_user_out_of_office WHERE practice_id = @p", new SmartParam("@p", Database.Practice));
+                db.ExecuteNonQuery("INSERT INTO workflow_user_delegates (practice_id, user_id, delegate_user_id, workflow_use_always_ind, tasks_ind) VALUES (@p, @u, @d, 'N', 'Y')",
+                    new SmartParam("@p", Database.Practice), new SmartParam("@u", Database.Creator), new SmartParam("@d", Database.Recipient));
+                db.ExecuteNonQuery("INSERT INTO sched_user_out_of_office (practice_id, user_id, out_of_office_ind, scheduled_ind) VALUES (@p, @u, 'Y', 'N')",
+                    new SmartParam("@p", Database.Practice), new SmartParam("@u", Database.Creator));
+            }
+
+            UserDelegateAuthorizer authorizer = new DelegateDataAccess(Database.Enterprise, Database.Practice, Database.Recipient.ToString())
+                .GetUserDelegateAuthorizers().Single();
+
+            Assert.Equal(Database.Creator, authorizer.UserAuth.UserId);
+            Assert.True(authorizer.TasksAllowed);
+            Assert.True(authorizer.IsOutOfOffice);
+            Assert.Equal(OutOfOfficeStatus.OutOfOffice, authorizer.OfficeStatus);
+        }
+    }
+
     [CollectionDefinition("Database")]
     public class DatabaseCollection
     {

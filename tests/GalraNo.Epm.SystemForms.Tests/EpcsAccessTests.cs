@@ -7,10 +7,11 @@ using Xunit;
 namespace GalraNo.Epm.SystemForms.Tests
 {
     // 007 ePCSAccess: registrar and prescriber status per user, stored encrypted in user_epcs, each change audited
-    // in epcs_audit_logical_access.
+    // in epcs_audit_logical_access; the DEA check of a prescriber's provider and the audit of certificate changes.
     public class EpcsAccessTests : IDisposable
     {
         private const int User = 97101, Reg1 = 97102, Reg2 = 97103, Admin = 97100;
+        private static readonly Guid Provider = new Guid("97100000-0000-0000-0000-000000000001");
 
         private static readonly VipTokenService.VipTokenServer s_Vip = VipService.Start(new System.Collections.Generic.Dictionary<string, string>());
 
@@ -29,6 +30,10 @@ namespace GalraNo.Epm.SystemForms.Tests
         {
             Database.Run("DELETE FROM user_epcs WHERE user_id BETWEEN 97100 AND 97199");
             Database.Run("DELETE FROM epcs_audit_logical_access WHERE user_id BETWEEN 97100 AND 97199");
+            Database.Run("DELETE FROM epcs_audit_certificates WHERE user_id BETWEEN 97100 AND 97199");
+            Database.Run("DELETE FROM epcs_signing_certificate WHERE user_id BETWEEN 97100 AND 97199");
+            Database.Run("DELETE FROM user_provider_xref WHERE user_id BETWEEN 97100 AND 97199");
+            Database.Run("DELETE FROM provider_practice_mstr WHERE provider_id = @p", new SmartParam("@p", Provider));
         }
 
         private static string Stored(string column, int user)
@@ -96,6 +101,37 @@ namespace GalraNo.Epm.SystemForms.Tests
             Assert.Equal(ePCSAccess.AccessStatusEnum.NotSet, ePCSAccess.GetPrescriberStatus(User));
             Assert.Equal(3, Audits(User, 0));
             Assert.Equal(1, Audits(Reg1, 0));
+        }
+
+        [Fact]
+        public void APrescriberWithTheDeaNumberOfTheirOwnProviderPassesTheDeaCheck()
+        {
+            Database.Run("INSERT INTO user_provider_relationship (relationship_id, relationship_desc) SELECT 971, 'Self' WHERE NOT EXISTS (SELECT 1 FROM user_provider_relationship WHERE relationship_id = 971)");
+            Database.Run("INSERT INTO provider_practice_mstr (provider_id, practice_id, dea_nbr) VALUES (@p, '0971', '')", new SmartParam("@p", Provider));
+            Database.Run("INSERT INTO user_provider_xref (enterprise_id, practice_id, user_id, provider_id, relationship_id) VALUES ('T0971', '0971', @u, @p, 971)",
+                new SmartParam("@u", User), new SmartParam("@p", Provider));
+
+            Assert.Equal(ePCSResultCodesEnum.FAILURE_USER_HAS_NO_DEA_NUMBER, ePCSAccess.HasDeaNumber(User, "0971").ResultCode);
+            Database.Run("UPDATE provider_practice_mstr SET dea_nbr = 'AB1234563' WHERE provider_id = @p", new SmartParam("@p", Provider));
+            Assert.Equal(ePCSResultCodesEnum.SUCCESS, ePCSAccess.HasDeaNumber(User, "0971").ResultCode);
+        }
+
+        [Fact]
+        public void DeletingAUsersSigningCertificateIsAudited()
+        {
+            Database.Run("INSERT INTO epcs_signing_certificate (user_id, enterprise_id, practice_id, certificate, password) VALUES (@u, 'T0971', '0971', 'stored', 'stored')",
+                new SmartParam("@u", User));
+
+            ePCSCertificate.DeleteCertificateForUser(User, "T0971", "0971", Admin);
+
+            using (DatabaseClient db = Database.Open())
+            using (var sdt = new SmartDataTable("SELECT audit_type, successful, created_by FROM epcs_audit_certificates WHERE user_id = @u", db, new SmartParam("@u", User)))
+            {
+                Assert.Equal(1, sdt.DataTable.Rows.Count);
+                Assert.Equal((int)ePCSAudit.AuditTypeEnum.UserDeletedSigningCertificate, Convert.ToInt32(sdt.DataTable.Rows[0]["audit_type"]));
+                Assert.Equal(1, Convert.ToInt32(sdt.DataTable.Rows[0]["successful"]));
+                Assert.Equal(Admin, Convert.ToInt32(sdt.DataTable.Rows[0]["created_by"]));
+            }
         }
     }
 }

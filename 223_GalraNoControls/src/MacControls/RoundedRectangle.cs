@@ -131,7 +131,7 @@ namespace GalraNo.Controls.MacControls
         {
             get;
             set;
-        }
+        } = string.Empty;
         /// <summary>
         /// Fore color used by this rounded control.
         /// </summary>
