@@ -256,9 +256,17 @@ namespace GalraNo.Data
             IDbDataParameter p = m_Command.CreateParameter();
             p.ParameterName = ProviderFactory.IsOdbc(m_Driver) ? sp.BareName : "@" + sp.BareName;
             p.Direction = sp.Direction;
-            if (sp.DataType.HasValue)
-                p.DbType = ToDbType(sp.DataType.Value);
             object v = sp.BoundValue;
+            if (sp.DataType.HasValue)
+            {
+                // A value of another kind than its declared type (036 declares Guids as VarChar and its codes and
+                // messages as SMALLINT): bound as its text for a text type, as its own type where it is no number.
+                DbType type = ToDbType(sp.DataType.Value);
+                if (v != DBNull.Value && IsText(type) && !(v is string))
+                    v = Convert.ToString(v, System.Globalization.CultureInfo.InvariantCulture);
+                if (v == DBNull.Value || Converts(v, type))
+                    p.DbType = type;
+            }
             if (sp.Direction != ParameterDirection.Input)
             {
                 if (p.Size == 0)
@@ -292,6 +300,21 @@ namespace GalraNo.Data
             {
                 throw new SmartDBException(ex.Message, ex) { CommandText = m_Command == null ? null : m_Command.CommandText };
             }
+        }
+
+        private static bool IsText(DbType type)
+        {
+            return type == DbType.AnsiString || type == DbType.AnsiStringFixedLength || type == DbType.String;
+        }
+
+        /// <summary>Whether a value converts to the declared number type (any value fits the other types).</summary>
+        private static bool Converts(object value, DbType type)
+        {
+            if (type != DbType.Int16 && type != DbType.Int32 && type != DbType.Decimal)
+                return true;
+            decimal number;
+            return value is IConvertible && decimal.TryParse(Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture),
+                System.Globalization.NumberStyles.Number, System.Globalization.CultureInfo.InvariantCulture, out number);
         }
 
         internal static DbType ToDbType(DbDataTypes type)

@@ -36,6 +36,8 @@ Public Module modMain
             gbMainAppLoading = False
             Return False
         End If
+        ' The workstation's settings (error log, local folder), as each component's own database start reads them.
+        gcMisc.LoadMicroMedINICache()
 
         gcPlayBook = New MITAREXPlayBook
         gcLicense = New ZENREROLicense(gcMisc, gcODBC)

@@ -70,7 +70,8 @@ odbcinst -i -s -l -r < "$tmp" >/dev/null
 rm -f "$tmp"
 
 # The EPM INI file that 170 reads from the Windows directory (the WINDIR setting of the EPM start command):
-# [Data Sources] Source1 names the DSN, whose section holds the login.
+# [Data Sources] Source1 names the DSN, whose section holds the login; [ENVIRONMENT] LocalDirectory is the
+# workstation's folder (error logs).
 WINDOWS_DIR=/var/lib/galrano/windows
 mkdir -p "$WINDOWS_DIR"
 [ -e "$WINDOWS_DIR/NGConfig.INI" ] || cat > "$WINDOWS_DIR/NGConfig.INI" <<INI
@@ -79,6 +80,8 @@ Source1=NGProd
 [NGProd]
 UID=$DBUSER
 PWD=$DBPASS
+[ENVIRONMENT]
+LocalDirectory=$WINDOWS_DIR\\
 INI
 # 110's significant-event log names the file in lower case.
 ln -sf NGConfig.INI "$WINDOWS_DIR/ngconfig.ini"

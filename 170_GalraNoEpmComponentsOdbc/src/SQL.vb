@@ -423,7 +423,7 @@ Public Enum TransTypeFormat
     ODBCDate = mmFormatDate
     DB_DATE = mmFormatDate
     mmDBDate = mmFormatDate
-    mmdbDateShort = mmFormatDate
+    mmdbDateShort = mmFormatDateTimeShortDateTZ
     mmDate = mmFormatDate
     mmDateInternal = mmFormatDate
     mmTypeDate = mmFormatDate
@@ -453,7 +453,7 @@ Public Enum TransTypeFormat
     mmtRowTimeStamp = mmFormatTimeStamp
     ' Times of day.
     mmTTTIME = mmFormatTime
-    mmdbTime = mmFormatTime
+    mmdbTime = mmFormatDateTimeTimeTZ
     ftypDBTime = mmFormatTime
     ' Ids and binary data.
     ttfGuid = mmFormatUniqueIdentifier

@@ -1,53 +1,51 @@
-Imports GalraNo.Epm.Components.Misc
-Imports GalraNo.Epm.Components.Odbc
+Imports GalraNo.Epm.Components.BusinessModel
 Imports GalraNo.Epm.Components.PaymentProcessing
-Imports GalraNo.Epm.Components.SignificantEvents
 
-' Card payments (178): the program (113's business model, 178's payment screen) makes a MITAREXProcessEtran
-' and hands the card sale to WebSvcPost, which names the card's vendor, looks in the database for an earlier
-' sale of the same payment, reads the vendor settings and only then posts the sale and reads the answer onto
-' the transaction. The EPM database object (170) opens only through Windows calls, so the post is followed to
-' that lookup: the tests take the step before it and the rules that need no database.
+' Card payments (178) through their public entry: the payment screen (PaymentProcessing, made with the session
+' objects of the EPM start and handed the payment transaction, then Go), and the rules of its engine. The card and
+' check methods a practice takes, and the processor its payments go to, are practice preferences that 267 names under
+' keys of another version (9101-9120) and no preference cache holds, so no method can be chosen and no sale reaches
+' the processor (stubs/CardProcessor, which declines every sale).
 Public Class PaymentProcessingTests
 
-    Private ReadOnly misc As New MITAREXMisc()
-    Private ReadOnly odbc As New NGEPMCDB()
-    Private ReadOnly sigEvents As New MITAREXSigEvents()
-
-    Public Sub New()
-        misc.SilentMode = True
-    End Sub
-
-    ' A swiped card sale through the program's entry: the vendor's name is taken from the card's vendor, then
-    ' the earlier-sale lookup needs the database; without an open database object it fails, so no sale is
-    ' posted and no answer lands on the transaction.
+    ' Process pressed on the screen of a 25.50 payment before a card or account is entered: the screen's own check
+    ' refuses it and nothing is posted for the transaction.
     <Fact>
-    Public Sub CardSaleIsNamedThenStopsAtTheEarlierSaleLookup()
-        Dim etran As New NGEPMCETransaction(misc, odbc, sigEvents)
-        With etran
-            .NewETransaction = True
-            .PayMethod = PayMethods.mmCreditCard
-            .ETranType = ETranTypes.mmETranTypeSale
-            .Vendor = ETVendors.mmVisa
-            .ID = "REF-0178"
-            .Amount = 25.5D
-            .CardNbr = "4111111111111111"
-            .CardholderName = "JANE DOE"
-            .ExpMonth = "12"
-            .ExpYear = Now.AddYears(2).ToString("yy")
-        End With
-        Dim oProcess As New MITAREXProcessEtran(misc, odbc, sigEvents)
-        oProcess.WebSvcPost(etran)
-
-        Assert.Equal("Visa", etran.VendorName)
-        Assert.True(String.IsNullOrEmpty(etran.Status))
-        Assert.True(String.IsNullOrEmpty(etran.AuthCode))
-        Assert.True(String.IsNullOrEmpty(etran.CCVendorIDNbr))
+    Public Sub ProcessWithoutCardDetailsIsRefusedAndNothingIsPosted()
+        Using s As New EpmSession("9367")
+            Dim tran As New MITAREXTransaction()
+            tran.PracticeID = s.PracticeId
+            tran.Id = Guid.NewGuid().ToString().ToUpper()
+            tran.Amount = "-25.50"
+            Dim pressed As Boolean = False
+            Dim messages = EpmSession.Messages(
+                Sub()
+                    Using screen As New PaymentProcessing(s.Misc, s.ODBC, s.PlayBook, s.EventSettings, s.SigEvents)
+                        screen.CurrentTrans = tran
+                        screen.GuarName = "JANE DOE"
+                        screen.Go()
+                    End Using
+                End Sub,
+                Sub(form)
+                    If pressed Then
+                        form.Close()
+                        Return
+                    End If
+                    pressed = True
+                    UiDriver.Find(Of Button)(form, "cmdProcess").PerformClick()
+                End Sub)
+            Assert.Contains("Not enough information collected.  All fields with red labels require an entry.", messages)
+            Assert.Null(s.Value("SELECT et_trans_id FROM etransactions WHERE trans_id = @p0", tran.Id))
+        End Using
     End Sub
 
     ' The card kind comes from the first digit, and the number's length must fit it.
     <Fact>
     Public Sub CardTypeFollowsFirstDigitAndLength()
+        Dim misc As New GalraNo.Epm.Components.Misc.MITAREXMisc()
+        misc.SilentMode = True
+        Dim odbc As New GalraNo.Epm.Components.Odbc.NGEPMCDB()
+        Dim sigEvents As New GalraNo.Epm.Components.SignificantEvents.MITAREXSigEvents()
         Dim oProcess As New MITAREXProcessEtran(misc, odbc, sigEvents)
         Dim etran As New NGEPMCETransaction(misc, odbc, sigEvents)
 

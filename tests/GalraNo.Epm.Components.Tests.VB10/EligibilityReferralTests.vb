@@ -4,9 +4,9 @@ Imports GalraNo.Epm.Components.Odbc
 
 ' Eligibility and referral (100), started as its callers start it: New MITAREXEligRef(...) and one of
 ' its public methods, in the demo mode the settings file gives (ManagedCareDemoMode=YES). The temp
-' folder comes from kernel32's GetTempPath; the EPM database object (170) is handed over
-' unconnected here (its connection waits for the SQL Server stand-in), so each job is followed to
-' its first database call: what it opened, what it reported, and where it stopped.
+' folder comes from kernel32's GetTempPath. The referral entry runs on the session objects of the EPM start; the
+' batch and response jobs are taken with a database object that never opened, where each reports its failed
+' database calls in turn.
 Public Class EligibilityReferralTests
 
     Private Shared Function NewEligRef() As MITAREXEligRef
@@ -54,14 +54,40 @@ Public Class EligibilityReferralTests
         Return reported
     End Function
 
-    ' A new referral (demo mode) gets its temp folder and builds its entry form, whose load reads the
-    ' patient's name and insurances from the database object: both reads are reported and the form
-    ' does not stay.
+    ' A new referral for a patient, as the insurance screens start it (MITAREXEligRef with the session objects of the
+    ' EPM start, demo mode): the entry screen opens under the patient's name and offers the patient's insurance with a
+    ' payer that the practice sends referrals to.
     <Fact>
-    Public Sub NewReferralStopsAtThePatientsNameAndInsurances()
-        Dim oEligRef = NewEligRef()
-        Dim reported = ErrorsReportedBy(Sub() oEligRef.Go())
-        Assert.Equal(New String() {"frmNewReferralEntry.MMGetPatName", "frmNewReferralEntry.MMGetInsurances"}, reported.ToArray())
+    Public Sub NewReferralOffersThePatientsReferralInsurance()
+        Using s As New EpmSession("9371")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Dim personPayer = Guid.NewGuid().ToString().ToUpper()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9371001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Test Health Plan', 'CI')", payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Test Health Plan', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
+                s.Exec("INSERT INTO practice_payers (practice_id, payer_id, eligibility_ind, referral_ind) VALUES (@p0, @p1, 'Y', 'Y')", s.PracticeId, payer)
+                s.Misc.ManagedCareDemoMode = "YES"
+                Dim oEligRef As New MITAREXEligRef(s.Misc, s.ODBC, s.ODBC, s.PlayBook, s.EventSettings, s.Security, s.SigEvents, s.License)
+                oEligRef.PersonID = person
+                Dim title As String = Nothing
+                Dim offered As String = Nothing
+                EpmSession.Messages(Sub() oEligRef.Go(),
+                    Sub(form)
+                        title = form.Text
+                        offered = CObj(UiDriver.Find(Of Control)(form, "cboInsurances")).ListItems(1).Text
+                        form.Close()
+                    End Sub)
+                Assert.Equal("New Referral Entry - Payne, Ann", title)
+                Assert.Equal("Test Health Plan/Payne, Ann/Self", offered)
+            Finally
+                s.Exec("DELETE FROM practice_payers WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM person_payer WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
     End Sub
 
     ' Batch eligibility from the appointments opens its request dialog; OK gathers the patients

@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Components.Insurance.AuthMaint
 
-' The authorisation screens (180) read and write through the EPM database object (part 170), which
-' is not connected here (its connection waits for the SQL Server stand-in), so no row is read or saved: the maintenance dialog opens after
-' reporting the failed load, and the tests take its paths up to the database.
+' The authorisation screens (180) on the EPM database object (170): with the session objects of the EPM start an
+' authorisation is saved and listed; with a database object never opened, the screen's own checks still refuse an
+' incomplete authorisation before anything is saved.
 Public Class AuthorizationTests
 
     Private Shared Function NewAuthorizations() As MITAREXAuthorizations
@@ -19,6 +19,51 @@ Public Class AuthorizationTests
         Dim f = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Return If(f Is Nothing, form.Text, CStr(f.GetValue(form)))
     End Function
+
+    ' Adding an authorisation for the patient's insurance as the insurance screens open the maintenance (180's
+    ' MITAREXAuthorizations with the session's objects): the dates and number of encounters entered are saved with
+    ' the code (dates as the EPM keeps them, yyyymmdd), and the authorisation listing of that insurance shows it.
+    <Fact>
+    Public Sub NewAuthorisationIsSavedAndListed()
+        Using s As New EpmSession("9363")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Dim personPayer = Guid.NewGuid().ToString().ToUpper()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name) VALUES (@p0, '9363001', @p1, @p2, 'Payne', 'Ann')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name) VALUES (@p0, 'Test Health Plan')", payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob) VALUES (@p0, @p1, @p2, 'Test Health Plan', '1')", personPayer, person, payer)
+                Dim oAuth As New MITAREXAuthorizations(s.Misc, s.ODBC, s.PlayBook, s.EventSettings)
+                oAuth.PersonID = person
+                oAuth.InsuredPersonID = person
+                oAuth.PayerID = payer
+                oAuth.PersonPayerID = personPayer
+                Dim saved As Boolean = False
+                EpmSession.Messages(Sub() oAuth.OpenAuthMaintenance("", "A100"),
+                    Sub(form)
+                        If saved Then Return
+                        saved = True
+                        CObj(UiDriver.Find(Of Control)(form, "txtEffDate")).CtlText = "01/01/2030"
+                        CObj(UiDriver.Find(Of Control)(form, "txtExpDate")).CtlText = "12/31/2030"
+                        UiDriver.Find(Of Control)(form, "txtNbrEncounters").Text = "3"
+                        UiDriver.Find(Of Button)(form, "cmdOK").PerformClick()
+                    End Sub)
+                Assert.Equal("A100 20300101 20301231 3 N", s.Value("SELECT auth_code || ' ' || start_date || ' ' || end_date || ' ' || encounters || ' ' || referral_ind FROM authorizations WHERE person_payer_id = @p0 AND practice_id = @p1", personPayer, s.PracticeId))
+                Dim listed As String = Nothing
+                EpmSession.Messages(Sub() oAuth.MMMaintainAuthCodes(),
+                    Sub(form)
+                        listed = CObj(UiDriver.Find(Of Control)(form, "lstListing")).List(0)
+                        form.Close()
+                    End Sub)
+                Assert.StartsWith(vbTab & "20300101" & vbTab & "20301231" & vbTab & "A100", listed.Substring(listed.IndexOf(vbTab)))
+            Finally
+                s.Exec("DELETE FROM authorizations WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM person_payer WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
+    End Sub
 
     ' Adding a new authorisation: the code comes in filled, and OK without an effective date is
     ' refused by the required-field check (nothing is saved); Cancel then closes the dialog.

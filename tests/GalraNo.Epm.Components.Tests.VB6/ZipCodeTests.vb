@@ -1,9 +1,8 @@
 Imports GalraNo.Epm.Components.ZipCode
 Imports GalraNo.Epm.Components.UI
 
-' The zip code lookup (152) loads zip_mstr and the county/country lists over SqlConnection on the
-' connection string of the process's database instance; no SQL Server is here, so the load reports
-' its failure and no code is found. The tests take ProcessZip's paths up to and around that load.
+' The zip code lookup (152): ProcessZip's path that needs no lookup (the lookup of a typed code on the database is
+' tested with 152's own tests in VB3).
 Public Class ZipCodeTests
 
     Private Class ZipBoxes
@@ -23,28 +22,6 @@ Public Class ZipCodeTests
             Lookup.AddAreaCode(AreaCode)
         End Sub
     End Class
-
-    ' A typed code is looked up in the master tables: their load fails here and is reported, and
-    ' ProcessZip returns False with the city left empty.
-    <Fact>
-    Public Sub LookupReportsTheFailedMasterLoad()
-        Dim messages As New List(Of String)
-        Dim boxes As ZipBoxes = Nothing
-        Dim bProcessed As Boolean = True
-        UiDriver.Run(Function()
-                         boxes = New ZipBoxes()
-                         boxes.Zip.Text = "12345"
-                         bProcessed = boxes.Lookup.ProcessZip()
-                         Return True
-                     End Function,
-                     Sub(form)
-                         messages.Add(AuthorizationTests.MessageText(form))
-                         form.Close()
-                     End Sub)
-        Assert.False(bProcessed)
-        Assert.Equal(String.Empty, boxes.City.Text)
-        Assert.StartsWith("An error has occurred in NGEPMZipCode - PopulateDataSets()", messages(0))
-    End Sub
 
     ' A blank code needs no lookup: ProcessZip returns True and clears the area code handed to the
     ' registered area-code boxes.

@@ -1,32 +1,34 @@
 Imports GalraNo.Epm.Components.Insurance.Rts
-Imports GalraNo.Epm.Components.Misc
-Imports GalraNo.Epm.Components.Odbc
 
-' Real-time eligibility (033): the server object builds a 270 from a patient and payer and hands it
-' to the RT client (104). Before it builds the request it stores the request's tracking row through
-' the EPM database object (170), which is not connected here (it waits for the SQL Server stand-in): the job stops
-' at that row, reports it once, and nothing reaches the RT client.
+' Real-time eligibility (033) with the session objects of the EPM start: the server object stores the request's
+' tracking row, then builds the 270 from the patient and payer and hands it to the RT client (104).
 Public Class InsuranceRtsTests
 
     <Fact>
-    Public Sub EligibilityRequestStopsAtItsTrackingRowHere()
-        Dim oServer As New NGEPMCRTTServer(New MITAREXMisc(), New NGEPMCDB(), Nothing)
-        Dim oBatchInfo As New MITAREXBatchInfo()
-        oBatchInfo.PersonID = "11111111-1111-1111-1111-111111111111"
-        oBatchInfo.InsuredPersonID = oBatchInfo.PersonID
-        oBatchInfo.PayerID = "22222222-2222-2222-2222-222222222222"
-        oBatchInfo.Seg2100B_NM1(3) = "SMITH"
-        oBatchInfo.Seg2100B_NM1(4) = "JANE"
-        Dim oRTCTrans As New GalraNo.RT.Client.Transaction()
-        Dim shown As New List(Of String)
-        Dim added As Boolean = UiDriver.Run(Function() oServer.AddEligibilityTransaction(oRTCTrans, oBatchInfo),
-                                            Sub(form)
-                                                shown.Add(form.GetType().Name)
-                                                form.Close()
-                                            End Sub)
-        Assert.False(added)
-        Assert.Equal(0, oRTCTrans.EligibilityRequestBatch.Count)
-        Assert.Equal(1, shown.Count)
+    Public Sub EligibilityRequestIsTrackedAndBuiltForThePayer()
+        Using s As New EpmSession("9370")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Try
+                Dim oServer As New NGEPMCRTTServer(s.Misc, s.ODBC, Nothing)
+                Dim oBatchInfo As New MITAREXBatchInfo()
+                oBatchInfo.PersonID = person
+                oBatchInfo.InsuredPersonID = person
+                oBatchInfo.PayerID = payer
+                oBatchInfo.Seg2100B_NM1(3) = "SMITH"
+                oBatchInfo.Seg2100B_NM1(4) = "JANE"
+                Dim oRTCTrans As New GalraNo.RT.Client.Transaction()
+                Dim added As Boolean
+                EpmSession.Messages(Sub() added = oServer.AddEligibilityTransaction(oRTCTrans, oBatchInfo))
+                Assert.True(added)
+                Dim request = oRTCTrans.EligibilityRequestBatch.Single().Transaction
+                Assert.Equal(payer, request.NgPayerId)
+                Assert.Equal("SMITH", request.Loop_2000A.Item(1).Loop_2000B.Item(1).Loop_2100B.NM1.Name)
+                Assert.Equal("E " & payer, s.Value("SELECT inquiry_type || ' ' || payer_id FROM elig_ref_transactions WHERE person_id = @p0", person))
+            Finally
+                s.Exec("DELETE FROM elig_ref_transactions WHERE person_id = @p0", person)
+            End Try
+        End Using
     End Sub
 
 End Class

@@ -35,7 +35,7 @@ Friend Module EpmDatabase
         Directory.CreateDirectory(windows)
         ' The start reads NGConfig.INI; 110's significant-event log names it ngconfig.ini.
         For Each name As String In New String() {"NGConfig.INI", "ngconfig.ini"}
-            File.WriteAllLines(Path.Combine(windows, name), New String() {"[Data Sources]", "Source1=" & Dsn, "[" & Dsn & "]", "UID=" & User, "PWD=" & Password})
+            File.WriteAllLines(Path.Combine(windows, name), New String() {"[Data Sources]", "Source1=" & Dsn, "[" & Dsn & "]", "UID=" & User, "PWD=" & Password, "[ENVIRONMENT]", "LocalDirectory=" & windows & "\"})
         Next
         ' kernel32's GetWindowsDirectory reads WINDIR; the EPM utilities' INI helper reads windir.
         Environment.SetEnvironmentVariable("WINDIR", windows)

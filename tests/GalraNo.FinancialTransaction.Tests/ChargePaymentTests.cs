@@ -54,6 +54,7 @@ namespace GalraNo.FinancialTransaction.Tests
             db.ExecuteNonQuery("DELETE FROM service_item_mstr WHERE service_item_lib_id = @l", new SmartParam("@l", libraryId));
             db.ExecuteNonQuery("DELETE FROM cpt4_code_mstr WHERE cpt4_code_id = 'T9921'");
             db.ExecuteNonQuery("DELETE FROM library_mstr WHERE library_id = @l", new SmartParam("@l", libraryId));
+            db.ExecuteNonQuery("DELETE FROM payer_mstr WHERE payer_id = @y", new SmartParam("@y", payerId.ToString().ToUpper()));
         }
 
         private ChargeData NewCharge(decimal amount)
@@ -177,10 +178,11 @@ namespace GalraNo.FinancialTransaction.Tests
         // The payment job as the program joins it: a payment on a posted charge, then 194's manager
         // recalculates the charge (113's charge screens call RecalculateChargeForEncounter) through 114's
         // engines and 036's data access. None of 194, 114 and 036 has a member that writes a payment, so
-        // the payment line is the posting screens' (above). A self-pay encounter of the test's own
-        // enterprise and practice: its library prices the item, the practice has taxes off.
+        // the payment line is the posting screens' (above). An encounter of the test's own enterprise and
+        // practice with its payer (the tax step reads the payer's master row): its library prices the item,
+        // the practice has taxes off. The run's report row is saved.
         [Fact]
-        public void ManagerRecalculatesAPaidCharge()
+        public void ManagerRecalculatesAPaidChargeAndSavesItsReport()
         {
             var engine = new ChargeEngine();
             var charge = NewCharge(100m);
@@ -188,16 +190,17 @@ namespace GalraNo.FinancialTransaction.Tests
             charge.ServiceItemLibraryId = libraryId;
             charge.LocationId = locationId;
             charge.RenderingId = providerId;
-            engine.CalculateBucketsForANewCharge(charge, null);
+            engine.CalculateBucketsForANewCharge(charge, payerId);
             Assert.True(engine.AddPatientProceduresAndChargesForNewRentalEnc(new[] { charge }, new[] { ProcedureFor(charge) }));
             PostPayment(charge, -60m);
             var posted = engine.GetChargeById(charge.ChargeId);
-            posted.PatientAmt = posted.LineItemBalance;
+            posted.Cob1Amt = posted.LineItemBalance;
             engine.UpdateChargeAmounts(new[] { posted });
-            db.ExecuteNonQuery("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, location_id, rendering_provider_id) VALUES (@e, 'E9901', @p, @person, 1, @t, @loc, @prov)",
+            db.ExecuteNonQuery("INSERT INTO payer_mstr (payer_id, payer_name) VALUES (@y, 'Test Health Plan')", new SmartParam("@y", payerId.ToString().ToUpper()));
+            db.ExecuteNonQuery("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, location_id, rendering_provider_id, cob1_payer_id) VALUES (@e, 'E9901', @p, @person, 1, @t, @loc, @prov, @y)",
                 new SmartParam("@e", encounterId), new SmartParam("@p", Practice), new SmartParam("@person", personId),
                 new SmartParam("@t", new DateTime(2024, 3, 4)),
-                new SmartParam("@loc", locationId.ToString()), new SmartParam("@prov", providerId.ToString()));
+                new SmartParam("@loc", locationId.ToString()), new SmartParam("@prov", providerId.ToString()), new SmartParam("@y", payerId));
 
             db.ExecuteNonQuery("INSERT INTO library_mstr (library_id, description, delete_ind) VALUES (@l, 'Test fees', 'N')", new SmartParam("@l", libraryId));
             db.ExecuteNonQuery("INSERT INTO enterprise_prefs (enterprise_id) VALUES ('E9901') ");
@@ -210,14 +213,17 @@ namespace GalraNo.FinancialTransaction.Tests
             var manager = new GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager();
             var results = manager.RecalculateChargeForEncounter(charge.ChargeId, encounterId).ToList();
 
-            // The library's price (120) replaces the charge's 100; the paid 60 stays, the patient owes the rest.
+            // The library's price (120) replaces the charge's 100; the paid 60 stays, the payer owes the rest.
             Assert.DoesNotContain(results, r => r.Failure);
             Assert.Contains(results, r => r.Code == "Q");
             var recalculated = engine.GetChargeById(charge.ChargeId);
             Assert.Equal(120m, recalculated.UnitPrice);
             Assert.Equal(120m, recalculated.Amt);
             Assert.Equal(60m, recalculated.LineItemBalance);
-            Assert.Equal(60m, recalculated.PatientAmt);
+            Assert.Equal(60m, recalculated.Cob1Amt);
+            Assert.Equal(0m, recalculated.PatientAmt);
+            Assert.Equal("Encounter was successfully recalculated.", db.ExecuteSmartValue(
+                "SELECT message_result FROM financial_trans_result WHERE source_id = @e AND source_type = 'V' AND code = 'Q'", new SmartParam("@e", encounterId)).GetString());
         }
 
         [Fact]
