@@ -21,8 +21,6 @@ ALTER TABLE appointment_members ADD COLUMN IF NOT EXISTS appt_id uuid;
 ALTER TABLE appointment_members ADD COLUMN IF NOT EXISTS appt_date timestamp;
 ALTER TABLE appointment_members ADD COLUMN IF NOT EXISTS resource_id uuid;
 ALTER TABLE appointment_members ADD COLUMN IF NOT EXISTS row_timestamp timestamp DEFAULT now();
-ALTER TABLE events ADD COLUMN IF NOT EXISTS row_timestamp timestamp DEFAULT now();
-ALTER TABLE resources ADD COLUMN IF NOT EXISTS row_timestamp timestamp DEFAULT now();
 ALTER TABLE location_mstr ADD COLUMN IF NOT EXISTS row_timestamp timestamp DEFAULT now();
 
 -- An appointment's slot (appointment_slots, open while it holds no appointment) freed when the appointment is

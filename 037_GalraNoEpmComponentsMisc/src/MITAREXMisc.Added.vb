@@ -26,7 +26,7 @@ Partial Public Class MITAREXMisc
         For i = LBound(aControls) To UBound(aControls)
             oCtl = aControls(i)
             If oCtl Is Nothing Then Continue For
-            If oCtl.GetType().GetProperty("CtlText") IsNot Nothing Then
+            If oCtl.GetType().Name.EndsWith("DateCombo") Then
                 ' Date combos show a mask ("__/__/____") until a whole date is typed.
                 bFilled = IsDate(CallByName(oCtl, "CtlText", CallType.Get))
             Else

@@ -28,11 +28,12 @@ Friend Module PreferencesNames
     Friend Const SS_CELL_TYPE_PICTURE As Integer = UI.MITAREXSpread.CellTypeConstants.CellTypePicture
 
     ' Column formats of the enterprise preferences' numeric columns (new values in Short's range, as
-    ' FormatCol keeps a Short; DBFormat's default case handles them).
-    Friend Const clsTTFLoNumber As TransTypeFormat = CType(20101, TransTypeFormat)
-    Friend Const clsTTFNumNoComma As TransTypeFormat = CType(20102, TransTypeFormat)
-    Friend Const clsTTFNoDelim As TransTypeFormat = CType(20103, TransTypeFormat)
-    Friend Const clsTTFNoDelimAndNumeric As TransTypeFormat = CType(20104, TransTypeFormat)
+    ' FormatCol keeps a Short; DBFormat's default case handles them). The database layer reads a
+    ' format's last three digits as the base format, so these end in three digits no format has.
+    Friend Const clsTTFLoNumber As TransTypeFormat = CType(20901, TransTypeFormat)
+    Friend Const clsTTFNumNoComma As TransTypeFormat = CType(20902, TransTypeFormat)
+    Friend Const clsTTFNoDelim As TransTypeFormat = CType(20903, TransTypeFormat)
+    Friend Const clsTTFNoDelimAndNumeric As TransTypeFormat = CType(20904, TransTypeFormat)
 
 End Module
 

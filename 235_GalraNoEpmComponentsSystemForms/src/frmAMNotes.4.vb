@@ -91,7 +91,7 @@ Partial Friend Class frmAMNotes
                     msCreateDate = mcODBC.DBGetDateTime("FULL")
                     .Vars(4) = msCreateDate
                     .VarFormat(4) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
-                    .Signature = SignatureFormat.mmSigFull
+                    .Signature = SignatureFormat.mmSigPartial
                     .Vars(5) = journalEncounterId
                     .Vars(6) = journalEncounterId
                 End With
@@ -230,7 +230,7 @@ Partial Friend Class frmAMNotes
                     .Vars(8) = UCase(msFolder)
                     .Vars(9) = msAppointmentID
                     .VarFormat(9) = TransTypeFormat.mmFormatText
-                    .Signature = SignatureFormat.mmSigFull
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 With mcTrans 'Setup for UPDATE
@@ -279,7 +279,7 @@ Partial Friend Class frmAMNotes
                     .Vars(10) = msDocID
                     .Vars(11) = msPageID
                     .VarFormat(11) = TransTypeFormat.mmFormatText
-                    .Signature = SignatureFormat.mmSigFull
+                    .Signature = SignatureFormat.mmSigPartial
                 End With
                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                 With mcTrans 'Setup for UPDATE
@@ -461,7 +461,7 @@ Partial Friend Class frmAMNotes
                     msCreateDate = mcODBC.DBGetDateTime("FULL")
                     .Vars(5) = msCreateDate
                     .VarFormat(5) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
-                    .Signature = SignatureFormat.mmSigFull
+                    .Signature = SignatureFormat.mmSigPartial
                     .Vars(6) = journalEncounterId
                     .Vars(7) = journalEncounterId
                 End With
@@ -512,7 +512,7 @@ Partial Friend Class frmAMNotes
                                     .Vars(6) = msLinkId
                                     .Vars(7) = journalEncounterId
                                     .Vars(8) = journalEncounterId
-                                    .Signature = SignatureFormat.mmSigFull
+                                    .Signature = SignatureFormat.mmSigPartial
                                 End With
                                 iRetValue = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
                             End If
@@ -668,7 +668,7 @@ Partial Friend Class frmAMNotes
                     msCreateDate = mcODBC.DBGetDateTime("FULL")
                     .Vars(5) = msCreateDate
                     .VarFormat(5) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
-                    .Signature = SignatureFormat.mmSigFull
+                    .Signature = SignatureFormat.mmSigPartial
                     .Vars(6) = journalEncounterId
                     .Vars(7) = journalEncounterId
                 End With

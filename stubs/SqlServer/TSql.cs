@@ -36,6 +36,15 @@ namespace SqlServer
             "COMMIT", "ROLLBACK", "PRINT", "RETURN"
         };
 
+        private static readonly HashSet<string> s_Other = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
+        {
+            "SELECT", "WITH", "IF", "BEGIN", "END", "SET", "WHILE", "GRANT", "REVOKE", "DENY", "USE", "GO", "MERGE", "VALUES",
+            "SAVEPOINT", "RELEASE", "START", "ABORT", "SHOW", "LOCK", "ANALYZE", "EXPLAIN", "COPY", "VACUUM", "CALL", "DO",
+            "LISTEN", "NOTIFY", "UNLISTEN", "PREPARE", "DEALLOCATE", "FETCH", "CLOSE", "OPEN", "DISCARD", "RESET", "COMMENT",
+            "REINDEX", "CLUSTER", "REFRESH", "TABLE", "CHECKPOINT", "RAISERROR", "THROW", "WAITFOR", "GOTO", "BREAK",
+            "CONTINUE", "DBCC", "BULK", "KILL", "BACKUP", "RESTORE"
+        };
+
         /// <summary>Types of T-SQL that PostgreSQL names otherwise (in CAST, CONVERT and CREATE TABLE).</summary>
         private static readonly Dictionary<string, string> s_Types = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase)
         {
@@ -75,6 +84,7 @@ namespace SqlServer
             UpdateFrom(t);
             Functions(t);
             Top(t);
+            NullColumns(t);
             return Join(t);
         }
 
@@ -208,7 +218,14 @@ namespace SqlServer
                 else if (char.IsDigit(c) || (c == '.' && i + 1 < s.Length && char.IsDigit(s[i + 1])))
                 {
                     while (j < s.Length && (char.IsLetterOrDigit(s[j]) || s[j] == '.')) j++;
+                    // T-SQL ends a number at a letter that does not continue it (94401and): the word after it is kept apart.
+                    int w = i;
+                    while (w < j && (char.IsDigit(s[w]) || s[w] == '.')) w++;
+                    if (w < j && !(s[i] == '0' && (s[w] == 'x' || s[w] == 'X')) && !((s[w] == 'e' || s[w] == 'E') && w + 1 < j && char.IsDigit(s[w + 1])))
+                        j = w;
                     list.Add(new Tok(K.Num, s.Substring(i, j - i)));
+                    if (j < s.Length && char.IsLetter(s[j]))
+                        list.Add(new Tok(K.Space, " "));
                 }
                 else if (char.IsLetter(c) || c == '_' || c == '@' || (c == '#' && i + 1 < s.Length && (char.IsLetter(s[i + 1]) || s[i + 1] == '_' || s[i + 1] == '#')))
                 {
@@ -314,6 +331,35 @@ namespace SqlServer
         #endregion
 
         #region Rewrites
+
+        /// <summary>
+        /// A bare NULL column of a query (SELECT NULL AS x) is an int on SQL Server, text on PostgreSQL: it is made an
+        /// int where the query hands its rows back (a SELECT of its own, no INTO and no UNION whose other columns would
+        /// give its type).
+        /// </summary>
+        private static void NullColumns(List<Tok> t)
+        {
+            int f = Next(t, 0);
+            if (f < 0 || !t[f].Is("SELECT") || t.Exists(k => k.Is("INTO") || k.Is("UNION") || k.Is("EXCEPT") || k.Is("INTERSECT")))
+                return;
+            int depth = 0;
+            for (int i = f + 1; i < t.Count; i++)
+            {
+                if (t[i].Kind == K.LParen) depth++;
+                else if (t[i].Kind == K.RParen) depth--;
+                else if (depth == 0 && t[i].Is("FROM"))
+                    return;
+                else if (depth == 0 && t[i].Is("NULL"))
+                {
+                    int p = Prev(t, i - 1), n = Next(t, i + 1);
+                    bool column = (p == f || (p >= 0 && t[p].Kind == K.Comma))
+                        && (n < 0 || t[n].Kind == K.Comma || t[n].Is("AS") || t[n].Is("FROM") || t[n].Kind == K.Semi
+                            || (t[n].Kind == K.Word && !t[n].Is("IS")) || t[n].Kind == K.QIdent);
+                    if (column)
+                        t[i] = new Tok(K.Word, "CAST(NULL AS int)");
+                }
+            }
+        }
 
         /// <summary>Table hints: "WITH (NOLOCK)" and "(NOLOCK)" after a table or alias go (PostgreSQL reads never block).</summary>
         private static void StripHints(List<Tok> t)
@@ -429,9 +475,15 @@ namespace SqlServer
         private static void Exec(List<Tok> t)
         {
             int f = Next(t, 0);
-            if (f < 0 || !(t[f].Is("EXEC") || t[f].Is("EXECUTE")))
+            if (f < 0)
                 return;
-            int n = Next(t, f + 1);
+            // A batch that begins with a procedure's name (no EXEC) runs that procedure, as T-SQL does.
+            string word = t[f].Text.Split(' ')[0]; // an earlier rewrite may have added to it (CREATE TEMP)
+            bool bare = t[f].Kind == K.Word && !word.StartsWith("@") && !s_StatementStart.Contains(word) && !s_Other.Contains(word)
+                && (Next(t, f + 1) < 0 || t[Next(t, f + 1)].Kind != K.Dot && t[Next(t, f + 1)].Kind != K.LParen && t[Next(t, f + 1)].Kind != K.Op);
+            if (!bare && !(t[f].Is("EXEC") || t[f].Is("EXECUTE")))
+                return;
+            int n = bare ? f : Next(t, f + 1);
             if (n < 0 || t[n].Kind == K.LParen || t[n].Kind == K.Str)
                 return;
             int end = n;
@@ -456,6 +508,12 @@ namespace SqlServer
                 }
                 if (t[i].Is("OUTPUT") || t[i].Is("OUT"))
                     continue;
+                // A word given as a value (EXEC p 'a', N) is that text, as T-SQL takes it.
+                if (t[i].Kind == K.Word && !t[i].Text.StartsWith("@") && !t[i].Is("NULL") && !t[i].Is("DEFAULT"))
+                {
+                    args.Append("'").Append(t[i].Text).Append("'");
+                    continue;
+                }
                 args.Append(t[i].Text);
             }
             t.Clear();

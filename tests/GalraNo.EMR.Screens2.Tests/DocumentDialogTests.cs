@@ -39,7 +39,15 @@ namespace GalraNo.EMR.Screens2.Tests
             var security = new DocumentSecurityForm();
             security.AddFolder(folder);
 
-            Assert.True(security.ShowDialogCom(Database.User));
+            try
+            {
+                Assert.True(security.ShowDialogCom(Database.User));
+            }
+            finally
+            {
+                // The item's permission position is past every group's rights: left behind, it stops other sign-ons.
+                Database.Execute("DELETE FROM security_items WHERE id_1 = 1 AND id_2 = 17 AND id_3 = 92011");
+            }
 
             Assert.Contains("Referral letter", files);
             Assert.Contains("Consent form", secured);

@@ -1,112 +1,180 @@
 Imports System.IO
 Imports System.Net
+Imports System.Reflection
 Imports System.Text
 Imports GalraNo.Epm.Components.Preferences
 Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Epm.Components.Odbc
 
 ' The preference screens (200), started as the EPM host starts them: MITAREXPreferences with the
-' host's helpers handed in, then Go with a mode. Mono has no WPF printing assembly, which the printer
-' preference (148) names, so the stand-in stubs/ReachFramework is copied beside the tests. Without a
-' sign-on or licence database each screen stops at its first security or licence check, before the
-' EPM database object (170), whose start needs Windows, is used. The EDI login test of the practice
-' EDI tab runs through the part's web-service client against a local service.
+' host's helpers handed in, then Go with a mode, on the local database behind the licence check
+' (EpmSession: a signed-on user of the test's own practice). Mono has no WPF printing assembly,
+' which the printer preference (148) names, so the stand-in stubs/ReachFramework is copied beside
+' the tests. The EDI login test of the practice EDI tab runs through the part's web-service client
+' against a local service.
 Public Class PreferencesTests
 
-    Private Shared Function NewPreferences(ByVal eMode As PreferenceMode) As MITAREXPreferences
-        Dim oMisc As New MITAREXMisc()
-        Dim oODBC As New NGEPMCDB()
-        Dim oPrefs As New MITAREXPreferences(oMisc, oODBC, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(),
-                                             New GalraNo.Epm.Components.EventSettings.MITAREXEventSettings(oMisc, oODBC),
-                                             New GalraNo.Shared.Licensing.License.ZENREROLicense(True),
-                                             New GalraNo.Epm.Components.Security.MITAREXSecurity(),
-                                             Nothing)
+    Private Const UserId As Integer = 94401
+    Private Const PracticeId As String = "9441"
+    Private Const EnterpriseId As String = "94401"
+    Private Const DefaultKey As String = "00000000-0000-0000-0000-000000000000"
+
+    Private Shared Function NewPreferences(ByVal s As EpmSession, ByVal eMode As PreferenceMode) As MITAREXPreferences
+        Dim oPrefs As New MITAREXPreferences(s.Misc, s.Db, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(),
+                                             New GalraNo.Epm.Components.EventSettings.MITAREXEventSettings(s.Misc, s.Db),
+                                             New GalraNo.Shared.Licensing.License.ZENREROLicense(s.Misc, s.Db),
+                                             s.Security, Nothing)
         oPrefs.Mode = eMode
         Return oPrefs
     End Function
 
-    ' Runs Go on a UI thread, closing each window it opens; returns the captions of the windows open
-    ' on screen or when an event of theirs failed, the first error a window's event raised (as the
-    ' host's thread-exception handler sees it) and the error Go itself ended with.
-    Private Shared Function Open(ByVal oPrefs As MITAREXPreferences, ByRef eventError As Exception, ByRef goError As Exception) As List(Of String)
-        Dim shown As New List(Of String)
-        Dim evErr As Exception = Nothing
-        Dim goErr As Exception = Nothing
-        Dim thread As New Threading.Thread(
-            Sub()
-                AddHandler Application.ThreadException, Sub(s, a)
-                                                            If evErr Is Nothing Then evErr = a.Exception
-                                                            For Each f As Form In Application.OpenForms
-                                                                If Not shown.Contains(f.Text) Then shown.Add(f.Text)
-                                                            Next
-                                                        End Sub
-                Dim timer As New Timer With {.Interval = 200}
-                AddHandler timer.Tick, Sub()
-                                           For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-                                               If f.Visible Then
-                                                   If Not shown.Contains(f.Text) Then shown.Add(f.Text)
-                                                   f.Close()
-                                               End If
-                                           Next
-                                       End Sub
-                timer.Start()
-                Try
-                    oPrefs.Go()
-                Catch ex As Exception
-                    goErr = ex
-                End Try
-                timer.Stop()
-            End Sub)
-        thread.SetApartmentState(Threading.ApartmentState.STA)
-        thread.IsBackground = True
-        thread.Start()
-        Assert.True(thread.Join(60000), "The windows did not close in time.")
-        eventError = evErr
-        goError = goErr
-        Return shown
+    ''' <summary>A control or field of a screen, by its member name.</summary>
+    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+        Dim flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim p = o.GetType().GetProperty(name, flags)
+        Return If(p IsNot Nothing, p.GetValue(o), o.GetType().GetField(name, flags).GetValue(o))
     End Function
 
-    ' The user preferences screen opens; its load stops at the update-access check of the user
-    ' preferences module, as no user is signed on (the token holds no rights).
-    <Fact>
-    Public Sub UserPreferencesOpenAndStopAtTheAccessCheck()
-        Dim eventError As Exception = Nothing, goError As Exception = Nothing
-        Dim shown = Open(NewPreferences(PreferenceMode.ngUserPreferences), eventError, goError)
-        Assert.Equal("User Preferences", shown.First())
-        Assert.IsType(Of NullReferenceException)(eventError)
-        Assert.Contains("CheckModuleUpdateAccess", eventError.StackTrace)
+    ''' <summary>
+    ''' Runs Go; the screen is handed to onScreen once, every message box is noted and closed. Returns the messages;
+    ''' eventError is the first error a window's event raised, as the host's thread-exception handler sees it.
+    ''' </summary>
+    Private Shared Function Open(ByVal oPrefs As MITAREXPreferences, ByVal onScreen As Action(Of Form), ByRef eventError As Exception) As List(Of String)
+        Dim messages As New List(Of String)
+        Dim evErr As Exception = Nothing
+        Dim handled As Boolean = False
+        UiDriver.Run(Function()
+                         AddHandler Application.ThreadException, Sub(o, a) If evErr Is Nothing Then evErr = a.Exception
+                         oPrefs.Go()
+                         Return True
+                     End Function,
+                     Sub(form)
+                         Dim text = form.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                         If text IsNot Nothing Then
+                             messages.Add(CStr(text.GetValue(form)))
+                             form.Close()
+                         ElseIf Not handled AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic) IsNot Nothing) Then
+                             ' A message box the load shows pumps the screen's messages: the screen is handed on
+                             ' only once no message box is open, that is once its load has ended.
+                             handled = True
+                             Try
+                                 onScreen(form)
+                             Catch ex As Exception
+                                 If evErr Is Nothing Then evErr = ex
+                                 form.Close()
+                             End Try
+                         End If
+                     End Sub, 60000)
+        eventError = evErr
+        Return messages
+    End Function
+
+    ''' <summary>
+    ''' The only messages the screens show: the database object's answer for the preferences whose keys no file gives
+    ''' a number for (267's PreferenceKeyID from 200001 on), which no cache holds.
+    ''' </summary>
+    Private Shared Sub UnnumberedPreference(ByVal message As String)
+        Assert.Matches("^NGEPMODBC::NGEPMCDB::Get(Prac|User)Pref - Invalid (practice|user) preference\.", message)
     End Sub
 
-    ' The enterprise preferences screen opens; its load stops at the licence check of the products
-    ' it shows, which finds no licence (the check stays in force).
+    ' The user's preferences are read into the screen and a change is saved to the user's row.
     <Fact>
-    Public Sub EnterprisePreferencesOpenAndStopAtTheLicenceCheck()
-        Dim eventError As Exception = Nothing, goError As Exception = Nothing
-        Dim shown = Open(NewPreferences(PreferenceMode.ngEnterprisePreferences), eventError, goError)
-        Assert.Equal("Enterprise Preferences", shown.First())
-        Assert.NotNull(eventError)
-        Assert.Contains("ZENREROLicense.ValidateLicense", eventError.StackTrace)
+    Public Sub UserPreferencesAreReadAndAChangeIsSaved()
+        Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
+            s.Exec("DELETE FROM epm_user_pref WHERE user_id = @p0", UserId)
+            s.Exec("INSERT INTO epm_user_pref (user_id, user_pref_id, fee_ticket_preview_ind, people_lookup_limit) VALUES (@p0, @p1, 'N', 300)", UserId, DefaultKey)
+            s.Open()
+            Dim limit As Object = Nothing
+            Dim eventError As Exception = Nothing
+            Try
+                Dim messages = Open(NewPreferences(s, PreferenceMode.ngUserPreferences),
+                                    Sub(form)
+                                        limit = CallByName(Member(form, "_spnLimit_5"), "Value", CallType.Get)
+                                        CType(Member(form, "chkFeeTicketPreview"), CheckBox).CheckState = CheckState.Checked
+                                        CType(Member(form, "cmdOK"), Button).PerformClick()
+                                    End Sub, eventError)
+                Assert.All(messages, AddressOf UnnumberedPreference)
+                Assert.Null(eventError)
+                Assert.Equal(300, CInt(limit))
+                Assert.Equal("Y/300/94401", s.Value("SELECT fee_ticket_preview_ind || '/' || people_lookup_limit || '/' || modified_by FROM epm_user_pref WHERE user_id = @p0", UserId))
+            Finally
+                s.Exec("DELETE FROM epm_user_pref WHERE user_id = @p0", UserId)
+            End Try
+        End Using
     End Sub
 
-    ' The appointment preferences check the multi-view operation before the screen is made: with no
-    ' sign-on database that check fails and no window opens.
+    ' The user's appointment preferences are read into the screen and a change is saved to them.
     <Fact>
-    Public Sub AppointmentPreferencesStopAtTheOperationCheckWithoutAWindow()
-        Dim eventError As Exception = Nothing, goError As Exception = Nothing
-        Dim shown = Open(NewPreferences(PreferenceMode.ngAppointmentPreferences), eventError, goError)
-        Assert.Empty(shown)
-        Assert.IsType(Of GalraNo.Data.SmartDBException)(goError)
-        Assert.Contains("MITAREXSecurity.CheckOperation", goError.StackTrace)
+    Public Sub AppointmentPreferencesAreReadAndAChangeIsSaved()
+        Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
+            s.Exec("DELETE FROM as_prefs WHERE user_id = @p0", UserId)
+            s.Exec("INSERT INTO as_prefs (practice_id, user_id, user_pref_id, as_appointment_conf_ind, as_kept_appts_ind) VALUES (@p0, @p1, @p2, 'Y', 'N')", PracticeId, UserId, DefaultKey)
+            s.Open()
+            Dim confirmed As Boolean = False
+            Dim eventError As Exception = Nothing
+            Try
+                Dim messages = Open(NewPreferences(s, PreferenceMode.ngAppointmentPreferences),
+                                    Sub(form)
+                                        confirmed = CType(Member(form, "chkAppConf"), CheckBox).Checked
+                                        CType(Member(form, "chkKeptAppts"), CheckBox).CheckState = CheckState.Checked
+                                        CType(Member(form, "cmdOK"), Button).PerformClick()
+                                    End Sub, eventError)
+                Assert.All(messages, AddressOf UnnumberedPreference)
+                Assert.Null(eventError)
+                Assert.True(confirmed)
+                Assert.Equal("Y/Y", s.Value("SELECT as_appointment_conf_ind || '/' || as_kept_appts_ind FROM as_prefs WHERE user_id = @p0", UserId))
+            Finally
+                s.Exec("DELETE FROM as_prefs WHERE user_id = @p0", UserId)
+            End Try
+        End Using
+    End Sub
+
+    ' The enterprise's preferences are read into the screen; the load then stops at the card-processing grid's
+    ' load, which no file of the part holds, before the screen can be saved.
+    <Fact>
+    Public Sub EnterprisePreferencesAreReadAndStopAtTheCardProcessingLoad()
+        Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
+            s.Exec("UPDATE enterprise_prefs SET self_pay_description = 'Cash patient' WHERE enterprise_id = @p0", EnterpriseId)
+            s.Open()
+            Dim label As String = Nothing
+            Dim eventError As Exception = Nothing
+            Open(NewPreferences(s, PreferenceMode.ngEnterprisePreferences),
+                 Sub(form)
+                     label = CType(Member(form, "txtSelfPay"), Control).Text
+                     CType(Member(form, "cmdCancel"), Button).PerformClick()
+                 End Sub, eventError)
+            Assert.Equal("Cash patient", label)
+            Assert.IsType(Of NotSupportedException)(eventError)
+            Assert.Contains("MMLoadCCProcessor", eventError.Message)
+        End Using
+    End Sub
+
+    ' The practice preferences form has neither designer code nor database steps in any file: Go says so.
+    <Fact>
+    Public Sub PracticePreferencesStopAtTheMissingDesignerCode()
+        Dim oMisc As New MITAREXMisc()
+        Dim oODBC As New NGEPMCDB()
+        Dim oPrefs As New MITAREXPreferences(oMisc, oODBC, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(), Nothing, Nothing, Nothing, Nothing)
+        oPrefs.Mode = PreferenceMode.ngPracticePreferences
+        Dim ex = Assert.Throws(Of NotSupportedException)(Sub() oPrefs.Go())
+        Assert.Contains("InitializeComponent", ex.Message)
     End Sub
 
     ' A mode that matches no screen opens none: Go shows only its message.
     <Fact>
     Public Sub AnUnsetModeShowsOnlyTheMessage()
-        Dim eventError As Exception = Nothing, goError As Exception = Nothing
-        Dim shown = Open(NewPreferences(CType(0, PreferenceMode)), eventError, goError)
-        Assert.Equal(1, shown.Count)
-        Assert.Null(eventError)
-        Assert.Null(goError)
+        Dim oMisc As New MITAREXMisc()
+        Dim oPrefs As New MITAREXPreferences(oMisc, New NGEPMCDB(), New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(), Nothing, Nothing, Nothing, Nothing)
+        Dim shown As New List(Of String)
+        UiDriver.Run(Function()
+                         oPrefs.Go()
+                         Return True
+                     End Function,
+                     Sub(form)
+                         shown.Add(form.GetType().Name)
+                         form.Close()
+                     End Sub)
+        Assert.Equal(New String() {"MessageBoxForm"}, shown.ToArray())
     End Sub
 
     ' A local EDI web service answering each request with the given status and SOAP body; the

@@ -229,27 +229,81 @@ Public Class ScannerTests
         Assert.Equal("IMG1", oScanner.ImageID1)
     End Sub
 
-    ' Storing a new patient picture makes a new image ID, then writes the file through the
-    ' database object's binary write, which fails here (not connected): the failure is shown, the
-    ' person is not linked and False is returned, the new ID staying in ImageID1.
+    Private Const PersonId As String = "C4430000-0000-0000-0000-000000000001"
+
+    Private Shared Sub Person(ByVal s As EpmSession, ByVal remove As Boolean)
+        s.Exec("DELETE FROM images WHERE image_id = 'I443-1'")
+        s.Exec("DELETE FROM person WHERE person_id = @p0", PersonId)
+        If remove Then Return
+        s.Exec("INSERT INTO person (person_id, enterprise_id, practice_id, person_nbr, last_name, first_name, image_id) VALUES (@p0, '94403', '9443', '944300000001', 'Payne', 'Ann', 'I443-1')", PersonId)
+        s.Exec("INSERT INTO images (image_id, compressed_ind) VALUES ('I443-1', 'Y')")
+    End Sub
+
+    ' Removing a patient's picture (on the database, behind the licence check) deletes the image and unlinks it
+    ' from the person.
     <Fact>
-    Public Sub StoringANewPictureStopsAtTheBinaryWrite()
-        Dim messages As New List(Of String), windows As New List(Of String)
-        Dim oScanner As MITAREXScanner = Nothing
-        Dim stored As Boolean = True
-        Run(Function()
-                oScanner = New MITAREXScanner(New MITAREXMisc(), New NGEPMCDB())
-                oScanner.ScanningMode = ScanningModes.ngModePatientPicture
-                oScanner.ImageFile1 = "picture.png"
-                oScanner.PersonID = "P1"
-                stored = oScanner.WriteImageToDB()
-                Return 0
-            End Function, Sub(f)
-                          End Sub, messages, windows)
-        Assert.False(stored)
-        Assert.Equal(1, messages.Count)
-        Assert.StartsWith("Error with DBWriteBinary:Insert. Error = ", messages(0))
-        Assert.True(Guid.TryParse(oScanner.ImageID1, Nothing))
+    Public Sub RemovingAPatientsPictureDeletesTheImageAndUnlinksIt()
+        Using s As New EpmSession(94403, "9443", "94403")
+            Person(s, False)
+            s.Open()
+            Try
+                Dim messages As New List(Of String), windows As New List(Of String)
+                Dim removed As Boolean = False
+                Run(Function()
+                        Dim oScanner As New MITAREXScanner(s.Misc, s.Db)
+                        oScanner.ScanningMode = ScanningModes.ngModePatientPicture
+                        oScanner.PersonID = PersonId
+                        oScanner.ImageID1 = "I443-1"
+                        removed = oScanner.DeleteImageFromDB()
+                        Return 0
+                    End Function, Sub(f)
+                                  End Sub, messages, windows)
+                Assert.True(removed)
+                Assert.Empty(messages)
+                Assert.Equal(0L, CLng(s.Value("SELECT count(*) FROM images WHERE image_id = 'I443-1'")))
+                Assert.Null(s.Value("SELECT image_id FROM person WHERE person_id = @p0", PersonId))
+            Finally
+                Person(s, True)
+            End Try
+        End Using
+    End Sub
+
+    ' Storing a new patient picture (on the database, behind the licence check) makes a new image ID, then writes
+    ' the file through the database object's binary write, which keeps the file in its image cache under the temp
+    ' folder's upper-cased path (a Windows folder name): here paths keep their case, so the write fails. The failure
+    ' is shown, the person is not linked and False is returned, the new ID staying in ImageID1.
+    <Fact>
+    Public Sub StoringANewPictureStopsAtTheImageCache()
+        Using s As New EpmSession(94403, "9443", "94403")
+            Person(s, False)
+            s.Exec("UPDATE person SET image_id = NULL WHERE person_id = @p0", PersonId)
+            s.Open()
+            Dim file = IO.Path.GetTempFileName()
+            Try
+                Using bmp As New Bitmap(4, 4)
+                    bmp.Save(file, Drawing.Imaging.ImageFormat.Png)
+                End Using
+                Dim messages As New List(Of String), windows As New List(Of String)
+                Dim oScanner As MITAREXScanner = Nothing
+                Dim stored As Boolean = True
+                Run(Function()
+                        oScanner = New MITAREXScanner(s.Misc, s.Db)
+                        oScanner.ScanningMode = ScanningModes.ngModePatientPicture
+                        oScanner.ImageFile1 = file
+                        oScanner.PersonID = PersonId
+                        stored = oScanner.WriteImageToDB()
+                        Return 0
+                    End Function, Sub(f)
+                                  End Sub, messages, windows)
+                Assert.False(stored)
+                Assert.Equal(New String() {"Error with DBWriteBinary:Insert. Error =  1"}, messages.ToArray())
+                Assert.True(Guid.TryParse(oScanner.ImageID1, Nothing))
+                Assert.Null(s.Value("SELECT image_id FROM person WHERE person_id = @p0", PersonId))
+            Finally
+                IO.File.Delete(file)
+                Person(s, True)
+            End Try
+        End Using
     End Sub
 
 End Class
