@@ -383,8 +383,8 @@ CREATE TABLE IF NOT EXISTS sched_user_daily (
     day_field_id                 varchar(36),
     seq_nbr                      integer
 );
--- The scheduling lists that the appointment preferences offer (resources and classifications as db/450 declares
--- them, which loads after this file), and the user's picks among them.
+-- The scheduling lists that the appointment preferences and the resource listing (219) offer (resources and
+-- classifications), and the user's picks among them.
 CREATE TABLE IF NOT EXISTS resources (
     practice_id varchar(4) NOT NULL,
     resource_id uuid NOT NULL,

@@ -155,7 +155,7 @@ Public Class MITAREXTabPage
 		End Set
     End Property
 
-    Private msText As String
+    Private msText As String = String.Empty
     Public Overloads Overrides Property Text() As String
         Get
             ' Once a tab page is attached, the tab's own text is returned. msText is used only

@@ -28,7 +28,9 @@ Partial Public Class MITAREXReportMisc
     Public Function GetRptTempTableName(sPreFix As String) As String
 
         If mcODBC.DBMS = DBMSList.SQLServer Then
-            GetRptTempTableName = "TT" & mcODBC.DBGetKey2(sPreFix)
+            ' The name as the database layer names its temp tables (CreateTempTableConversion puts "#" before
+            ' it on SQL Server), so the statements, filters and drops that use it name the table created.
+            GetRptTempTableName = mcODBC.GetTempTableName("TT" & mcODBC.DBGetKey2(sPreFix), Nothing)
         Else
             GetRptTempTableName = "#" & mcODBC.DBGetKey2(sPreFix)
         End If

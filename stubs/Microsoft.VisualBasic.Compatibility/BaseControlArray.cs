@@ -8,7 +8,7 @@ using System.Windows.Forms;
 
 namespace Microsoft.VisualBasic.Compatibility.VB6
 {
-    public abstract class BaseControlArray : Component, ISupportInitialize
+    public abstract class BaseControlArray : Component, ISupportInitialize, IEnumerable
     {
         private readonly SortedDictionary<short, object> m_controls = new SortedDictionary<short, object>();
         private readonly Dictionary<object, short> m_indices = new Dictionary<object, short>();

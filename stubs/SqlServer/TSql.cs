@@ -422,6 +422,16 @@ namespace SqlServer
                     if (v != null)
                         t[i] = new Tok(K.Word, v);
                 }
+                else if (k.Kind == K.Word && k.Text.IndexOf('#') > 0)
+                {
+                    // a name with # inside (an index of a #temp table: XPK#TT...) is a quoted name
+                    t[i] = new Tok(K.QIdent, "\"" + k.Text.ToLowerInvariant() + "\"");
+                }
+                else if (k.Kind == K.Word && (k.Is("CLUSTERED") || k.Is("NONCLUSTERED")))
+                {
+                    // index kinds SQL Server keeps and PostgreSQL has not: the index is made plain
+                    t[i] = new Tok(K.Space, string.Empty);
+                }
                 else if (k.Kind == K.Word && k.Text[0] == '#')
                 {
                     t[i] = new Tok(K.QIdent, "\"" + k.Text.ToLowerInvariant() + "\"");

@@ -66,22 +66,26 @@ Public Class ReportFilterTests
         Return oFilter
     End Function
 
-    ' The filter dialog opens for the report, its tabs built, and Cancel closes it as cancelled.
+    ' A report's filter screen opened from its listing (129's resource listing, 219) on the EPM database: with every
+    ' column taken off the list, OK gives the screen's own message and leaves it open; Cancel then closes it and
+    ' no report is run.
     <Fact>
-    Public Sub FilterDialogOpensAndCancels()
-        Dim oFilter = NewReportFilter(New GalraNo.Epm.Components.Misc.MITAREXMisc())
-        oFilter.DisplayFilter = True
-        Dim shown As New List(Of String)
-        UiDriver.Run(Function()
-                         oFilter.Go()
-                         Return True
-                     End Function,
-                     Sub(form)
-                         shown.Add(form.Text)
-                         UiDriver.Find(Of Button)(form, "cmdCancel").PerformClick()
-                     End Sub)
-        Assert.Equal(New String() {"GalraNo Report Filter: Charges"}, shown.ToArray())
-        Assert.True(oFilter.Cancelled)
+    Public Sub ReportWithoutColumnsIsRefused()
+        ReportRun.Session("9372", "93702")
+        Try
+            Dim report = RunReport(AddressOf GalraNo.Epm.Shared.modReportListings.MMRptResourceList,
+                                   Sub(filter)
+                                       Dim columns As Object = UiDriver.Find(Of Control)(filter, "lstColumns")
+                                       For i As Integer = 0 To CInt(columns.ListCount) - 1
+                                           columns.Checked(i) = False
+                                       Next
+                                   End Sub)
+            Assert.True(report.FilterShown)
+            Assert.Equal({"There must be a minimum of 1 column in the report."}, report.Messages.ToArray())
+            Assert.Null(report.Designer)
+        Finally
+            EndSession("9372", "93702")
+        End Try
     End Sub
 
     ' Report-server run (batch login, silent, no dialog): Go loads the report's columns, totals and

@@ -56,13 +56,13 @@ Public Class ClaimReportTests
         Dim acFlds = Filters(oRpts)
 
         Assert.Equal(11, UBound(acTS))
-        Assert.StartsWith("CREATE TABLE #" & acTbls(1).TempTblName, acTS(1).Sql)
+        Assert.StartsWith("CREATE TABLE " & acTbls(1).TempTblName, acTS(1).Sql)
         Assert.EndsWith("practice_id = 'O''01' ", acTS(2).Sql)
         Assert.Equal(CByte(52), acTbls(2).TempTblType)
         Assert.Equal(2S, acFlds(1).SQLStatement)
         Assert.Equal("52", acFlds(1).TabType)
         Assert.Equal("AND ce.library_id = " & acTbls(2).TempTblName & ".library_id", acFlds(1).TempTableSQL)
-        Assert.Equal("#" & acTbls(1).TempTblName, oRpts.TransType.Table)
+        Assert.Equal(acTbls(1).TempTblName, oRpts.TransType.Table)
     End Sub
 
     ' Claim production status: the caller's claim-edit table is read in step 2 and the mode picks
@@ -89,7 +89,7 @@ Public Class ClaimReportTests
         oRpts.TempTable = "#send_claims"
         oRpts.MMRptElectronicSend()
         Dim acTS = Steps(oRpts)
-        Dim sTbl As String = "#" & Tables(oRpts)(1).TempTblName
+        Dim sTbl As String = Tables(oRpts)(1).TempTblName
 
         Assert.StartsWith("INSERT INTO " & sTbl & " ", acTS(2).Sql)
         Assert.EndsWith("FROM #send_claims  snd", acTS(2).Sql)

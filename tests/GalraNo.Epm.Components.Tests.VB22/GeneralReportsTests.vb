@@ -100,9 +100,9 @@ Public Class GeneralReportsTests
         Dim d = Build("MMRptPatientStatus")
         Assert.Contains("MessageBoxForm", d.Shown)
         Assert.Equal(2, UBound(d.TempTables))
-        Assert.StartsWith("TTFA", d.TempTables(1).TempTblName)
+        Assert.StartsWith("#TTFA", d.TempTables(1).TempTblName)
         Assert.Equal(8, UBound(d.Statements))
-        Assert.Contains("INSERT into #" & d.TempTables(1).TempTblName, d.Statements(2).Sql)
+        Assert.Contains("INSERT into " & d.TempTables(1).TempTblName, d.Statements(2).Sql)
         Assert.Equal(11, UBound(d.Columns))
         Assert.Equal(1, UBound(d.Filters))
     End Sub
