@@ -2,8 +2,8 @@ Imports GalraNo.Epm.Components.Outlook
 Imports OL = Microsoft.Office.Interop.Outlook
 
 ' The Outlook export (230) reads resources and appointments through the EPM database object (part
-' 170), which is not connected here (its connection waits for the SQL Server stand-in), so no
-' appointment row reaches the export.
+' 170); handed one that was never opened, no appointment row reaches the export (the export on an
+' open database is VB8's OutlookExportTests).
 ' The test takes the dialog's path: open, report the database failure, Load Data, exit.
 Public Class OutlookTests
 
