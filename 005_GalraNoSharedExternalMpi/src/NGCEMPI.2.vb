@@ -91,10 +91,10 @@ Partial Public Class NGCEMPI
         End With
         Dim sHIEGatewayURL As String = ""
         Dim ilResult As Integer
-        ' Only a result of 1 counts as success, and only the first column of the first row is
-        ' read. Any other result gives an empty URL.
+        ' Only success (True, as the other loads here test it) reads the URL, the first column of the
+        ' first row. Any other result gives an empty URL.
         ilResult = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asSQLData, 0, 0))
-        If ilResult = 1 Then
+        If ilResult = True Then
             sHIEGatewayURL = asSQLData(1, 1).ToString()
         Else
             sHIEGatewayURL = ""

@@ -202,8 +202,8 @@ Public Class MITAREXDateCombo
         Set(ByVal Value As String)
             Dim dtTemp As Date
             ' A value that parses is reformatted to MM/dd/yyyy and the calendar is synced to it.
-            ' Any other value stays in the text box as given.
-            mtxtDate.Text = Value
+            ' Any other value stays in the text box as given; Nothing empties it (Mono's masked box takes no Nothing).
+            mtxtDate.Text = If(Value, String.Empty)
             If Date.TryParse(Value, dtTemp) Then
                 mrawData = dtTemp.ToString(DATE_FORMAT)
                 mtxtDate.Text = mrawData

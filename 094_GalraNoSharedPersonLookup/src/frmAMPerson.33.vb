@@ -326,10 +326,10 @@ l_Error:
 				ImageGear.Formats.ImGearCommonFormats.Initialize()
 			Catch imgEx As ImageGear.Core.ImGearException
 				If imgEx.ErrorCode <> ImageGear.Core.ImGearErrorCodes.IMG_ERR_LICENSE_EXPIRED Then 'AR 15042
-					mcMisc.MMErrorMsg(imgEx, "NGAMPerson", "InitializeDrarivan")
+					gcMisc.MMErrorMsg(imgEx, "NGAMPerson", "InitializeDrarivan")
 				End If
 			Catch ex As Exception
-				mcMisc.MMErrorMsg(ex, "NGAMPerson", "InitializeDrarivan")
+				gcMisc.MMErrorMsg(ex, "NGAMPerson", "InitializeDrarivan")
 			End Try
 		End If
 	End Sub

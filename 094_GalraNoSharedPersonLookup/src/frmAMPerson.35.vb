@@ -319,7 +319,7 @@ LocalExit:
         cSearchAddRemove = Nothing
         Exit Sub
 LocalErr:
-        mcMisc.MMErrorMsg(Err, TypeName(Me), "SetRaceOrder")
+        gcMisc.MMErrorMsg(Err, TypeName(Me), "SetRaceOrder")
 
         Resume LocalExit
 

@@ -502,7 +502,8 @@ Partial Friend Class frmPersonLookup
 		chkNonPerson.TabStop = True
 
 		With txtCity
-			If bClear = True Then .Text = vbNullString
+			' An empty text, not Nothing: Mono's text box raises TextChanged for Nothing over an empty text, whose handler comes back here.
+			If bClear = True Then .Text = String.Empty
 			.BackColor = System.Drawing.Color.FromArgb(y)
 			.ReadOnly = False
 			.TabStop = True

@@ -793,7 +793,7 @@ Public Enum PermPosModule
     PA_PN2_PERSON = 9409
     PA_PN3_PERSON_PRIVACY = 9410
     PatientsProviders = 9411
-    PersonDemographics = 9412
+    PersonDemographics = ngPersonMaintSecure
     PositionEmployer = 9413
     ' Scanner (025): its form checks this module only for the patient picture, so it is the person picture's.
     Scanner = ngPersonPictureSecure

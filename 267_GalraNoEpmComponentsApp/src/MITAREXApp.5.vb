@@ -376,7 +376,6 @@ Public Enum CacheMode
 	AllActiveTeamCodes
 	AllContracts
 	AllTeamCodes
-	CachedAttendingPhysicians
 	CachedReferringPhysicians
 	CommonTeamCodes
 	CommonTransmitTeamCodes
@@ -395,7 +394,6 @@ Public Enum CacheMode
 	MasterEntity
 	MasterEntityByQuery
 	PMLocation_Account
-	PMLocation_All
 	PMLocation_OrderLocations
 	PMLocation_Visit
 	PatientTeamCodes
@@ -412,6 +410,8 @@ Public Enum CacheMode
 	Locations = mmCacheModeLocations0
 	SchedulingLocations = mmCacheModeSchedulingLocations
 	RenderingProviders = mmCacheModeAttendingProviders0
+	CachedAttendingPhysicians = mmCacheModeAttendingProviders0
+	PMLocation_All = mmCacheModeLocations0
 End Enum
 
 ''' <summary>

@@ -16,6 +16,18 @@ namespace SqlServer
 {
     internal sealed class TdsSession
     {
+        /// <summary>A line on the console; a console that is gone (its reader ended) loses it and the session goes on.</summary>
+        private static void Log(string line)
+        {
+            try
+            {
+                Console.WriteLine(line);
+            }
+            catch (System.IO.IOException)
+            {
+            }
+        }
+
         private sealed class Param
         {
             public string Name;       // without @
@@ -119,7 +131,7 @@ namespace SqlServer
             {
                 // The database connection was lost (or the session failed otherwise): the client's connection
                 // ends with it, as when SQL Server ends a session.
-                Console.WriteLine("[" + m_Spid + "] session ended: " + e.Message);
+                Log("[" + m_Spid + "] session ended: " + e.Message);
             }
             finally
             {
@@ -803,7 +815,7 @@ namespace SqlServer
 
         private void Error(int number, string message)
         {
-            Console.WriteLine("[" + m_Spid + "] error " + number + ": " + message);
+            Log("[" + m_Spid + "] error " + number + ": " + message);
             m_W.Message(true, number, 1, 16, message, ServerName, string.Empty, 1);
         }
 

@@ -73,6 +73,8 @@ namespace GalraNo.EMR.PatientInfo.Tests
                 // Its output is not the test run's (a server left holding the run's output would keep it open).
                 var server = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServer.exe") + "\" 1433")
                     { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true });
+                server.BeginOutputReadLine();
+                server.BeginErrorReadLine();
                 EventHandler stop = (s, e) => { if (!server.HasExited) server.Kill(); };
                 AppDomain.CurrentDomain.DomainUnload += stop;
                 AppDomain.CurrentDomain.ProcessExit += stop;

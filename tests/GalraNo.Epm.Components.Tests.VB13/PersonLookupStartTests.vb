@@ -1,11 +1,7 @@
 Imports GalraNo.Core
 Imports GalraNo.Data
-Imports GalraNo.[Shared].PersonLookup
-Imports GalraNo.Epm.Components.Misc
-Imports GalraNo.Epm.Components.Odbc
 
-' The EPM program's start (GalraNo.Epm.MainApplication) and the person lookup (094) as the
-' encounter payer (139) starts it.
+' The EPM program's start (GalraNo.Epm.MainApplication).
 Public Class PersonLookupStartTests
 
     Private Const UserId As Integer = 93401
@@ -86,40 +82,6 @@ Public Class PersonLookupStartTests
         Assert.Equal(2, logins)
         Assert.Equal("Invalid login attempt. Please try again.", messages(0))
         Assert.Contains(messages, Function(m) m.Contains("License Validation Failed"))
-    End Sub
-
-
-    ' The lookup as 139 opens it for a patient search, on the session's misc and database objects (the database
-    ' opened from the INI file and DSN NGProd). Go first checks the database object's preference caches (170's
-    ' CheckValidCache): the secondary practice cache that it reads has no table in 267's InitApp, so the check fails,
-    ' the lookup drops the session's objects for new ones, which know no practice, and says so; neither the lookup
-    ' nor the person editor opens. (Lookup and editor share this check, so one test covers both entries.)
-    <Fact>
-    Public Sub PatientLookupStopsAtThePreferenceCacheCheck()
-        EpmDatabase.Ready()
-        Dim oMisc As New MITAREXMisc
-        oMisc.ErrorLogfile = IO.Path.Combine(IO.Path.GetTempPath(), "personlookup-tests.log")
-        oMisc.User = "93401"
-        oMisc.PracticeID = "9341"
-        oMisc.EnterpriseID = "93401"
-        Dim oODBC As New NGEPMCDB
-        oODBC.MMMisc = oMisc
-        Assert.Equal(-1S, oODBC.DBInitEnvironment())
-        Dim oLookup As New ZENREROPersonLookup(oMisc, oODBC, Nothing, Nothing, Nothing, Nothing, Nothing)
-        oLookup.Mode = SearchMode.ngSearchPatients
-        Dim shown As New List(Of String)
-        Dim ex = Record.Exception(Sub() UiDriver.Run(Function()
-                                                          oLookup.Go()
-                                                          Return True
-                                                      End Function,
-                                                      Sub(form)
-                                                          Dim text = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-                                                          shown.Add(If(text Is Nothing, form.GetType().Name, CStr(text.GetValue(form))))
-                                                          form.Close()
-                                                      End Sub))
-        Assert.Null(ex)
-        Assert.False(oODBC.CheckValidCache())
-        Assert.Equal(New String() {"No practice id was passed to Person Lookup:  ."}, shown.ToArray())
     End Sub
 
 End Class

@@ -33,7 +33,9 @@ namespace GalraNo.Interfaces.QueueManager.Tests
             if (!Listening())
             {
                 string exe = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServer.exe");
-                var server = System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("mono", "\"" + exe + "\" 1433") { UseShellExecute = false });
+                var server = System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("mono", "\"" + exe + "\" 1433") { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true });
+                server.BeginOutputReadLine();
+                server.BeginErrorReadLine();
                 AppDomain.CurrentDomain.ProcessExit += (s, e) => { if (!server.HasExited) server.Kill(); };
                 for (int i = 0; i < 100 && !Listening(); i++)
                     System.Threading.Thread.Sleep(100);

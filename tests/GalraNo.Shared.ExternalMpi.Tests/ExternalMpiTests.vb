@@ -14,12 +14,11 @@ Imports GalraNo.Shared.ExternalMpi
 Imports HieGatewayPatientService
 
 ' The external MPI lookup (005) on the EPM session's database object (170, opened from the INI file and DSN NGProd
-' on the SQL Server stand-in, EpmDatabase). Go turns the lookup on from the practice's preference, which 170 reads
-' through 267's preference cache; that cache answers nothing here (267's AppClassInit finds no table for its
-' functions cache), so Go leaves the lookup in GalraNo-only mode and never reads the external system, its trust
-' level or the gateway's discovery address. The gateway tests set the trust level through the lookup's own property
-' and put the discovery address where GetExternalSystemID would have left it, then take the lookup's gateway path
-' against the gateway stand-in; the link tests keep the person's external ids in person_external_xref.
+' on the SQL Server stand-in, EpmDatabase). Go turns the lookup on from the practice's preference (267's practice
+' cache, practice_misc) and reads the practice's preferred external system, its trust level and the gateway's
+' discovery address (sys_info); the search then goes through the gateway stand-in. The other gateway tests set the
+' trust level and the discovery address on the lookup directly; the link tests keep the person's external ids in
+' person_external_xref.
 Public Class ExternalMpiTests
     Implements IDisposable
 
@@ -72,15 +71,41 @@ Public Class ExternalMpiTests
         Return oEMPI
     End Function
 
-    ' Go asks the practice's preference through the session's database object; 267's cache answers nothing, so the
-    ' lookup stays in GalraNo-only mode.
+    ' Go asks the practice's preference through the session's database object; set, it reads the practice's
+    ' preferred external system (trusted) and the gateway's address, and a search by external id finds the patient
+    ' at the gateway.
     <Fact>
-    Public Sub Go_StaysOffWhileThePracticePreferenceCacheAnswersNothing()
-        Dim oEMPI As NGCEMPI = NewLookup(Nothing, Nothing)
+    Public Sub Go_TurnsTheLookupOnForThePracticeAndFindsThePatientAtTheGateway()
+        Using db As New DatabaseClient(New InstanceMgr("GalraNo.Shared.ExternalMpi.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+            Dim oUrl As SmartValue = db.ExecuteSmartValue("SELECT hie_gateway_discovery_svc_url FROM sys_info")
+            Dim clean As Action = Sub()
+                                      For Each sTable As String In New String() {"practice_misc", "intrf_practice", "external_system_pract"}
+                                          db.ExecuteNonQuery("DELETE FROM " & sTable & " WHERE practice_id = '9005'")
+                                      Next
+                                      db.ExecuteNonQuery("DELETE FROM external_system WHERE external_system_id = 9005")
+                                  End Sub
+            clean()
+            Try
+                db.ExecuteNonQuery("INSERT INTO practice_misc (practice_id, external_mpi_ind, override_ent_empi_ind) VALUES ('9005', 'Y', 'Y')")
+                db.ExecuteNonQuery("INSERT INTO intrf_practice (enterprise_id, practice_id, external_system_id, log_enabled_ind) VALUES ('90050', '9005', 9005, 'N')")
+                db.ExecuteNonQuery("INSERT INTO external_system (external_system_id, external_system_name, empi_trusted_connection, patient_only_synch_ind) VALUES (9005, 'Index 9005', 'Y', 'N')")
+                db.ExecuteNonQuery("INSERT INTO external_system_pract (external_system_id, practice_id, mpi_preferred_ind) VALUES (9005, '9005', 'Y')")
+                db.ExecuteNonQuery("UPDATE sys_info SET hie_gateway_discovery_svc_url = @u", New SmartParam("@u", msDiscoveryUrl))
+                Dim oEMPI As NGCEMPI = NewLookup(Nothing, Nothing)
 
-        oEMPI.Go()
+                oEMPI.Go()
 
-        Assert.Equal(NGCEMPI.ngMPIMode.ngMPIModeGalraNoOnly, oEMPI.MPIMode)
+                Assert.Equal(NGCEMPI.ngMPIMode.ngMPIModeExternal, oEMPI.MPIMode)
+                Assert.True(oEMPI.ValidExternalSetup)
+                Assert.Equal("Y", oEMPI.TrustedLinkInd)
+                oEMPI.GetEMPIByExtId("E100", "Lovelace")
+                Assert.Equal(1, oEMPI.Count)
+                Assert.Equal("Ada", oEMPI.ReturnFirstName(1))
+            Finally
+                db.ExecuteNonQuery("UPDATE sys_info SET hie_gateway_discovery_svc_url = @u", New SmartParam("@u", If(oUrl.IsNull, DBNull.Value, oUrl.Value)))
+                clean()
+            End Try
+        End Using
     End Sub
 
     ' Linking a person to an external system keeps the person's id there; it is read back for that system, and a new
