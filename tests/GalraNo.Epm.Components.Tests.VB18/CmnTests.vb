@@ -206,11 +206,12 @@ Public Class CmnTests
         Assert.Equal(sExpected, CStr(result))
     End Sub
 
-    ' Job: the CMN list of an encounter. Its Load sets up the list, whose database call (DBTransMulti
-    ' of the 170 object) fails here; the return code is raised by MITAREXMisc.Process, and the list
-    ' loader has no error handler, so the error leaves Load.
+    ' The CMN list of an encounter on a database object that was never opened (the CMN saved for an
+    ' encounter's payer on an open one is VB17's): its Load sets up the list, whose database call
+    ' (DBTransMulti of the 170 object) fails, and the list loader has no error handler, so the error
+    ' leaves Load.
     <Fact>
-    Public Sub CmnListStopsAtItsDatabaseCall()
+    Public Sub CmnListOnAnUnopenedDatabaseFailsOutOfItsLoad()
         SignOn("0001")
         Dim errors As New List(Of Exception)
         Dim onError As Threading.ThreadExceptionEventHandler = Sub(sender, e) errors.Add(e.Exception)
@@ -227,7 +228,7 @@ Public Class CmnTests
             RemoveHandler Application.ThreadException, onError
         End Try
         Assert.Equal(1, errors.Count)
-        Assert.Contains("MITAREXMisc.Process", errors(0).StackTrace)
+        Assert.Contains("NGEPMCDB.DBTransMulti", errors(0).StackTrace)
         Assert.Contains("frmCMNINfo.Sql", errors(0).StackTrace)
     End Sub
 
