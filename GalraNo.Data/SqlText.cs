@@ -26,7 +26,8 @@ namespace GalraNo.Data
         /// <summary>SQL Server statement text as PostgreSQL takes it: the SQL Server stand-in's translation.</summary>
         public static string ForPostgreSql(string text)
         {
-            return SqlServer.TSql.ToPostgreSql(text);
+            // A procedure's bare name stays one: the command calls it with its parameters ("{call proc(?,...)}").
+            return IsProcedureName(text) ? text : SqlServer.TSql.ToPostgreSql(text);
         }
 
         /// <summary>

@@ -13,6 +13,8 @@ Public Class EntryFormTests
     Private ReadOnly mtxtNext As New TextBox With {.Name = "txtNext"}
 
     Public Sub New()
+        ' Mono asks CUPS for the printers once a process first prints: the local printer's server is named before.
+        Environment.SetEnvironmentVariable("CUPS_SERVER", "127.0.0.1:6310")
         mdtcDOB.SetBounds(10, 10, 120, 21)
         mtxtCopay.SetBounds(10, 40, 120, 21)
         mcboState.SetBounds(10, 70, 200, 21)

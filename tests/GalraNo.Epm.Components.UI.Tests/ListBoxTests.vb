@@ -16,6 +16,8 @@ Public Class ListBoxTests
     Private ReadOnly m_Form As New Form With {.Name = Screen}
 
     Public Sub New()
+        ' Mono asks CUPS for the printers once a process first prints: the local printer's server is named before.
+        Environment.SetEnvironmentVariable("CUPS_SERVER", "127.0.0.1:6310")
         EpmDatabase.Ready()
         m_Local = New DatabaseClient(New InstanceMgr("GalraNo.Epm.Components.UI.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
         Clean()
