@@ -481,8 +481,9 @@ ExcelErrorExit:
             End If
         End If 'SilentMode
 
-        If oExcel IsNot Nothing Then
-            ' Dropping the COM reference is needed for the Excel process to end after Quit.
+        ' Dropping the COM reference is needed for the Excel process to end after Quit (a spreadsheet program that
+        ' is no COM object holds none).
+        If oExcel IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(oExcel) Then
             System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcel)
         End If
         oCell = Nothing

@@ -157,7 +157,8 @@ Public Enum DateComboSelections
 	PreviousYearEnd = 9908
 	ThisFiscalPeriodEnd = 9909
 	PreviousFiscalPeriodEnd = 9910
-	mmeDateRange = 9911
+	' The report filter's date range left unset: its combo on no date filter (229 leaves such a filter out).
+	mmeDateRange = mmDtNoFilter
 	NGEPMDBDATESELECTEDRANGE = 9912
 End Enum
 

@@ -460,8 +460,9 @@ Public Enum TransTypeFormat
     mmTransTypeGUID = mmFormatUniqueIdentifier
     FormatParm_GUID = mmFormatUniqueIdentifier
     ngBinary = mmFormatBinary
-    ' 134 ReportsMisc, no counterpart here: report create/modify/last-run timestamps.
-    NGCONVDATETIMEMIL = 9701
+    ' 134 ReportsMisc: report create/modify/last-run timestamps read as date and time to the second ending A or P
+    ' (134's NGDate adds the M); no counterpart here for the one it writes.
+    NGCONVDATETIMEMIL = mmFormatDateTimeFullChar4WithSeconds
     NGDATETIMEMILJULIAN = 9702
     ' Another version's names (229 ReportsFilter).
     DC_DATE = mmFormatDate

@@ -1,6 +1,9 @@
 ' Report filter enums the form reads and no part declares (own gaps of this part).
 ' epmFilterTypes: the filter-table type byte of a report's temp table; a member takes the value of the
-' 134 ReportTempTbls member for the same table, the rest (no such table there) take 210 and up.
+' 134 ReportTempTbls member for the same table, the rest (no such table there) take 210 and up. The
+' library lists that the filter list loader (frmReportFilter.7) reads from library_mstr (types 14, 113, 52,
+' 53, 73, 54, 19, 46, 47, 51, in its order) are the members that the "Libraries" column setup names, in its
+' order (which name stood for which library is not known; the setup treats them alike).
 Public Enum epmFilterTypes As Byte
     edrReportingPhysicians = 2
     Resource = 3
@@ -95,22 +98,22 @@ Public Enum epmFilterTypes As Byte
     ApproverFilter = 210
     AutoLetterClaimFilter = 211
     BrcAppealsEvent = 212
-    BrcFollowupLetters = 213
-    BrcInitialLetters = 214
-    BrcLetters = 215
-    BrcMiscLetters = 216
-    BrcReports = 217
-    BrcReviewEvent = 218
+    BrcFollowupLetters = 73
+    BrcInitialLetters = 54
+    BrcLetters = 113
+    BrcMiscLetters = 19
+    BrcReports = 52
+    BrcReviewEvent = 53
     CpReasonCodes = 219
     CreatorFilter = 220
     DenReasonCodes = 221
-    EobCommentLibraries = 222
-    EobPrintLibraries = 223
-    EobTranCommentLibraries = 224
+    EobCommentLibraries = 47
+    EobPrintLibraries = 46
+    EobTranCommentLibraries = 51
     FinancialAssistCodes = 225
     GuarantorFilter = 226
     PayPrCodeFrom = 227
-    PrintPrevLibraries = 228
+    PrintPrevLibraries = 14
     ProviderTitle = 229
     TransCodeMessageLibraries = 230
 End Enum

@@ -1419,7 +1419,8 @@ Public Enum PreferenceKeyID As Integer
     ELIG_CLAIMS_STATUS_PROFILE_LIB_ID = 9603
 
     ' Scheduling reports (219 Sql.Scheduling): the practice's labels for the appointment user-defined
-    ' fields, resource intervals on, and more than one contact number per patient.
+    ' fields and more than one contact number per patient; resource intervals on is the practice's
+    ' allowing resources their own time intervals (as 137's GetResourceInterval reads it).
     UserDefined1 = 9771
     UserDefined2 = 9772
     UserDefined3 = 9773
@@ -1428,7 +1429,7 @@ Public Enum PreferenceKeyID As Integer
     UserDefined6 = 9776
     UserDefined7 = 9777
     UserDefined8 = 9778
-    RESOURCE_INTERVAL_ON = 9779
+    RESOURCE_INTERVAL_ON = mmASAllowTimeIntervalOverridesInd
     PracticeSupportsMultipleContactNumbers = 9780
     
     ' Insurance screens (060 Insurance): keys they read that no member above stands for.
@@ -1454,27 +1455,30 @@ Public Enum PreferenceKeyID As Integer
     patientidlabel = 9820
     selectTriggeredEligRefFlag = 9821
     NGGetCommBoxUserPref = 9822
-    ' Another version's names (229 ReportsFilter).
+    ' Another version's names (229 ReportsFilter): the report location prompt, the first fiscal quarter
+    ' (practice_misc report_first_qtr) and the mid-level providers' label.
     LimitEPMReportLocations = mmReportPrefLocationLimitPromptInd
-    FirstFiscQtrName = 9901
-    Lbl_MidLevPhys = 9902
-    MidLevelPhysRelationshipLabelPref = 9903
-    PREF_RPT_TIME = 9904
-    PREF_USER_DEF_ACTION_NAME = 9905
-    PREF_USER_DEF_CREDENTIAL = 9906
-    PREF_USER_DEF_DEGREE = 9907
-    PREF_USER_DEF_FIRST_NAME = 9908
-    PREF_USER_DEF_LAST_NAME = 9909
-    PREF_USER_DEF_MID_NAME = 9910
-    PREF_USER_DEF_PRV_PREF_NAME = 9911
-    PREF_USER_DEF_SPECIALTY_CODE = 9912
-    PREF_USER_DEF_STAFFID = 9913
-    PREF_USER_DEF_SUFFIX_NAME = 9914
-    PREF_USER_DEF_TITLE = 9915
-    PREF_USER_DEF_VISTA_NAME = 9916
-    PrefPQRSSpecialtyLibraryID = 9917
-    REPORT_RUN_OFF_LINE_SQL = 9918
-    RnU_RPT_COMPLETED_DAYS = 9919
+    FirstFiscQtrName = mmReportFirstQtr
+    Lbl_MidLevPhys = MidLevelProviderName
+    MidLevelPhysRelationshipLabelPref = MidLevelProviderName
+    ' 229's keys that no cache column holds: in the practice block of 1000, past its cache's columns, so
+    ' each reads as unset (Nothing), as 1026 to 1036 above.
+    PREF_RPT_TIME = 1037
+    PREF_USER_DEF_ACTION_NAME = 1038
+    PREF_USER_DEF_CREDENTIAL = 1039
+    PREF_USER_DEF_DEGREE = 1040
+    PREF_USER_DEF_FIRST_NAME = 1041
+    PREF_USER_DEF_LAST_NAME = 1042
+    PREF_USER_DEF_MID_NAME = 1043
+    PREF_USER_DEF_PRV_PREF_NAME = 1044
+    PREF_USER_DEF_SPECIALTY_CODE = 1045
+    PREF_USER_DEF_STAFFID = 1046
+    PREF_USER_DEF_SUFFIX_NAME = 1047
+    PREF_USER_DEF_TITLE = 1048
+    PREF_USER_DEF_VISTA_NAME = 1049
+    PrefPQRSSpecialtyLibraryID = 1050
+    REPORT_RUN_OFF_LINE_SQL = 1051
+    RnU_RPT_COMPLETED_DAYS = 1052
     ' Person lookup (094): names its screens use.
     acDefaultSearchbyVal = 94001
     acImaging_Drive_313 = 94002
@@ -1988,10 +1992,11 @@ Public Enum PreferenceKeyID As Integer
     ' The system constants group the practice preferences (200) read as SystemConstants.<key>: SystemConstants names the group, not a key, and the key reads as the member after it.
     SystemConstants = 200101
     SocSecNoMask = 200102
-    ' The report designer's (010) settings, which no source numbers: new keys from 010001, as the other
+    ' The report designer's (010) large-report bypass and its floor: another version's names.
+    LargeReportsFloor = mmReportLrgRptBypassFloor
+    LargeReportsBypass = mmReportLrgRptBypassInd
+    ' The report designer's (010) other settings, which no source numbers: new keys from 010003, as the other
     ' parts number theirs (only uniqueness matters; no such row is stored, so each reads as unset).
-    LargeReportsFloor = 10001
-    LargeReportsBypass = 10002
     GCARFRMainTitleKey = 10003
     GCARFRTargetEncInfoKey = 10004
     GCARFRRptTypeKey = 10005

@@ -697,6 +697,8 @@ namespace SqlServer
             int close = Close(t, open);
             var starts = new List<int> { open };
             starts.AddRange(Commas(t, open, close));
+            // from the last column back: a type rewritten into fewer tokens (char(4)) moves only what follows it
+            starts.Reverse();
             foreach (int s in starts)
             {
                 int col = Next(t, s + 1);

@@ -5,14 +5,10 @@ Imports GalraNo.Epm.Components.Reports.Sql.Claims
 Imports GalraNo.Epm.Components.Reports.TempTables
 
 ' The claim report definitions (029) as the report listings (129) take them for the report
-' designer (010): the session's practice is set (and, for some reports, the caller's source table
-' or job practice), an MMRpt method is called, and the temp tables, SQL steps, filters, columns
-' and final select are read back. The database layer (170) is not connected here: it reaches the
-' database only over SqlClient, through the SQL Server stand-in. So the database calls these
-' setups make (the server time behind each temp-table name, a few look-ups) fail and are logged
-' silently, and the setups go on with the names built without them, as after any such failure. The statements are SQL Server's
-' (#temp tables, two-argument isnull, + on strings, UPDATE ... FROM), which the local PostgreSQL
-' does not run (and most of their tables are not there), so they are checked as text.
+' designer (010), built without a session: the session's practice is set (and, for some reports, the
+' caller's source table or job practice), an MMRpt method is called, and the temp tables, SQL steps,
+' filters, columns and final select are read back as text (the branches each definition takes). A
+' definition run on the database through its filter screen is ClaimReportRunTests.
 Public Class ClaimReportTests
 
     Private Shared Function NewClaimRpts(Optional ByVal sPracticeID As String = "0001") As MITAREXClaimRpts
@@ -44,26 +40,6 @@ Public Class ClaimReportTests
         oRpts.ReportFilterFields(acFilterFields)
         Return acFilterFields
     End Function
-
-    ' Claim edit library: the session's practice (its quote doubled) limits step 2, and the library
-    ' filter is added to step 2 through the library temp table (type 52) whose name it joins.
-    <Fact>
-    Public Sub ClaimEditLibraryIsLimitedToThePracticeAndFilteredByLibrary()
-        Dim oRpts = NewClaimRpts("O'01")
-        oRpts.MMRptClaimEditMstr()
-        Dim acTS = Steps(oRpts)
-        Dim acTbls = Tables(oRpts)
-        Dim acFlds = Filters(oRpts)
-
-        Assert.Equal(11, UBound(acTS))
-        Assert.StartsWith("CREATE TABLE " & acTbls(1).TempTblName, acTS(1).Sql)
-        Assert.EndsWith("practice_id = 'O''01' ", acTS(2).Sql)
-        Assert.Equal(CByte(52), acTbls(2).TempTblType)
-        Assert.Equal(2S, acFlds(1).SQLStatement)
-        Assert.Equal("52", acFlds(1).TabType)
-        Assert.Equal("AND ce.library_id = " & acTbls(2).TempTblName & ".library_id", acFlds(1).TempTableSQL)
-        Assert.Equal(acTbls(1).TempTblName, oRpts.TransType.Table)
-    End Sub
 
     ' Claim production status: the caller's claim-edit table is read in step 2 and the mode picks
     ' the statuses.

@@ -7,13 +7,13 @@ Imports GalraNo.Epm.Components.Reports.FilterFields
 Imports GalraNo.Epm.Components.Reports.Sql.General
 Imports GalraNo.Epm.Components.Reports.TempTables
 
-' The general report definitions (082) as the report listings (129 modReportListings) use them:
-' the session objects are handed to MITAREXGeneralRpts, an MMRpt method sets the report up, and
-' the temp tables, statements, columns and filter fields are read back for the report designer.
-' The EPM database object (170) is not connected here (it waits for the SQL Server stand-in), so every database call
-' of a setup fails, shows its error and answers "ERROR"; the setups go on with that answer (the
-' temp-table keys, for example, are made from it) and hand back the whole definition, which the
-' designer (010, not built) would then run.
+' The general report definitions (082) as the report listings (129 modReportListings) use them,
+' built without a session: the session objects are handed to MITAREXGeneralRpts, an MMRpt method
+' sets the report up, and the temp tables, statements, columns and filter fields are read back for
+' the report designer. The database object (170) is not opened here, so each database call of a
+' setup shows its error and answers "ERROR", and the setups go on with that answer (the rules below
+' hold for every definition). A definition run on the database as the listings offer it is
+' GeneralReportRunTests.
 Public Class GeneralReportsTests
 
     Public Class Definition
@@ -91,21 +91,6 @@ Public Class GeneralReportsTests
                 Return Build(sMethod)
         End Select
     End Function
-
-    ' The job followed to the database: the setup's first database call (the key of its
-    ' report-rows table) fails and shows its error, and the definition is still handed back in
-    ' full, its tables named from the failed key.
-    <Fact>
-    Public Sub PatientStatusIsSetUpOnTheDatabaseObjectsAnswers()
-        Dim d = Build("MMRptPatientStatus")
-        Assert.Contains("MessageBoxForm", d.Shown)
-        Assert.Equal(2, UBound(d.TempTables))
-        Assert.StartsWith("#TTFA", d.TempTables(1).TempTblName)
-        Assert.Equal(8, UBound(d.Statements))
-        Assert.Contains("INSERT into " & d.TempTables(1).TempTblName, d.Statements(2).Sql)
-        Assert.Equal(11, UBound(d.Columns))
-        Assert.Equal(1, UBound(d.Filters))
-    End Sub
 
     ' The designer ties a list filter to the temp table whose TempTblType equals the filter's
     ' TabType (010 frmRptDesigner.20; 0, the default, ties none): each such filter's type must be

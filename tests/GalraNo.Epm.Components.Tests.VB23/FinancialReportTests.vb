@@ -3,10 +3,10 @@ Imports GalraNo.Epm.Components.Reports.Columns
 Imports GalraNo.Epm.Components.Reports.Sql.Financial
 
 ' The financial report definitions (243) as the report listings (129) take them for the report
-' designer (010): InitCom hands over the session objects, an MMRpt method sets the report up, and
-' the statements and columns are read back. The database layer (170) is not connected here (it
-' waits for the SQL Server stand-in), so its calls fail and are logged silently, and the setups go on as after
-' any such failure.
+' designer (010), built without a session: InitCom hands over the session objects, an MMRpt method
+' sets the report up, and the statements and columns are read back (the database object is not
+' opened here, so its calls fail silently and the setups go on as after any such failure). A
+' definition run on the database as the listings offer it is FinancialReportRunTests.
 Public Class FinancialReportTests
 
     Private Shared Function NewReports() As MITAREXFinancialRpts

@@ -3,11 +3,11 @@ Imports GalraNo.Epm.Components.Reports.Excel
 Imports DocumentFormat.OpenXml.Packaging
 Imports X = DocumentFormat.OpenXml.Spreadsheet
 
-' The designer's Excel export (010) is not reached here (the designer stops at its database read, see
-' ReportDesignerTests). Its staging (161) is run as the export runs it on the report server (silent
-' mode, version 12 or later): the report's cells go into the cells collection, which writes them as a
-' CSV file; the spreadsheet program made by CreateObject("Excel.Application") imports that file through
-' a text query table with the collection's column types and saves the workbook as .xlsx.
+' The Excel export's staging (161) as the designer's export runs it on the report server (silent mode,
+' version 12 or later): the report's cells go into the cells collection, which writes them as a CSV
+' file; the spreadsheet program made by CreateObject("Excel.Application") imports that file through a
+' text query table with the collection's column types and saves the workbook as .xlsx. The export from
+' a report on the screen is ReportDesignerRunTests.
 Public Class ExcelExportTests
 
     Private Shared Sub Put(ByVal oCells As MITAREXExcelCells, ByVal lRow As Integer, ByVal lCol As Integer, ByVal sValue As String,

@@ -3,11 +3,9 @@ Imports GalraNo.Epm.Components.Reports.Columns
 Imports GalraNo.Epm.Components.Reports.Properties
 
 ' The report designer (010) as its entry object SydeNia runs a report definition: the definition's
-' properties and columns are handed over, Go opens the designer form, which checks the definition and
-' then reads the practice's large-report preferences from the EPM database (170). That database is not
-' connected here (it waits for the SQL Server stand-in), so the preference read gives
-' nothing and the run stops there; the tests take the run up to that read. Silent mode (the report
-' server's) raises instead of showing messages.
+' properties and columns are handed over and Go opens the designer form, which checks the definition
+' before anything is read from the database (silent mode, the report server's, raises instead of
+' showing messages). A definition run on the database is ReportDesignerRunTests.
 Public Class ReportDesignerTests
 
     Private Shared Function RunDefinition(ByVal sReportName As String, ParamArray ByVal aiAliases() As Short) As Exception
@@ -32,15 +30,6 @@ Public Class ReportDesignerTests
                                                    End Function,
                                                    Sub(form) form.Close()))
     End Function
-
-    ' A definition with a name and aliased columns passes the designer's checks and runs up to the
-    ' practice preference read, where it stops with no database.
-    <Fact>
-    Public Sub ReportDefinitionRunsUpToTheDatabase()
-        Dim ex = RunDefinition("Zip Code", 1, 2)
-        Assert.NotNull(ex)
-        Assert.Contains("Object reference not set", ex.Message)
-    End Sub
 
     ' Every column needs its own ColumnAlias: a column without one, or two sharing one, ends the load
     ' with the designer's message before anything is read from the database.

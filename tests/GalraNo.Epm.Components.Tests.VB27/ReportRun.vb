@@ -47,15 +47,17 @@ Friend Module ReportRun
     Private s_Local As DatabaseClient
 
     ''' <summary>
-    ''' The session of a user signed on for the practice, on the EPM database: the enterprise, the practice and the
-    ''' user (id = the enterprise number, in a security group of the practice) are written first.
+    ''' The session of a user signed on for the practice, on the EPM database: the enterprise, the practice (with its
+    ''' preference row) and the user (id = the practice number, as user ids are small numbers; in a security group of
+    ''' the practice) are written first.
     ''' </summary>
     Public Sub Session(ByVal practiceId As String, ByVal enterpriseId As String)
         EpmDatabase.Ready()
         EndSession(practiceId, enterpriseId)
-        Dim userId As Integer = CInt(enterpriseId)
+        Dim userId As Integer = CInt(practiceId)
         Exec("INSERT INTO enterprise (enterprise_id, enterprise_name, delete_ind) VALUES (@p0, 'Report Enterprise', 'N')", enterpriseId)
         Exec("INSERT INTO practice (enterprise_id, practice_id, practice_name, delete_ind) VALUES (@p0, @p1, 'Report Practice', 'N')", enterpriseId, practiceId)
+        Exec("INSERT INTO practice_misc (practice_id) VALUES (@p0)", practiceId)
         Exec("INSERT INTO user_mstr (user_id, login_id, delete_ind, last_name, first_name) VALUES (@p0, @p1, 'N', 'Reporter', 'Rita')", userId, "report." & enterpriseId)
         Exec("INSERT INTO security_groups (group_id, enterprise_id, practice_id, group_name) VALUES (@p0, @p1, @p2, 'Reports')", userId, enterpriseId, practiceId)
         Exec("INSERT INTO user_group_xref (user_id, group_id) VALUES (@p0, @p0)", userId)
@@ -63,6 +65,9 @@ Friend Module ReportRun
         modCommon.gcODBC = New NGEPMCDB()
         modCommon.gcODBC.MMMisc = modCommon.gcMisc
         If modCommon.gcODBC.DBInitEnvironment() <> -1 Then Throw New InvalidOperationException("The EPM database did not open.")
+        modCommon.gcMisc.LoadMicroMedINICache()
+        ' Today's date as the program holds it once signed on (the report filters' default date ranges start from it).
+        modCommon.gcMisc.TodaysDate = modCommon.gcODBC.DBGetDateTime("YYYYMMDD")
         modCommon.gcODBCRS = modCommon.gcODBC
         modCommon.gcPlayBook = New GalraNo.Epm.Components.Playbook.MITAREXPlayBook()
         modCommon.gcSecurity = New GalraNo.Epm.Components.Security.MITAREXSecurity()
@@ -73,10 +78,11 @@ Friend Module ReportRun
 
     ''' <summary>Removes the rows that Session wrote.</summary>
     Public Sub EndSession(ByVal practiceId As String, ByVal enterpriseId As String)
-        Dim userId As Integer = CInt(enterpriseId)
+        Dim userId As Integer = CInt(practiceId)
         Exec("DELETE FROM user_group_xref WHERE user_id = @p0", userId)
         Exec("DELETE FROM security_groups WHERE group_id = @p0", userId)
         Exec("DELETE FROM user_mstr WHERE user_id = @p0", userId)
+        Exec("DELETE FROM practice_misc WHERE practice_id = @p0", practiceId)
         Exec("DELETE FROM practice WHERE practice_id = @p0", practiceId)
         Exec("DELETE FROM enterprise WHERE enterprise_id = @p0", enterpriseId)
     End Sub
@@ -91,6 +97,26 @@ Friend Module ReportRun
         s_Local.ExecuteNonQuery(sql, pars.ToArray())
     End Sub
 
+    ''' <summary>The rows a select on the local database gives, each as its columns' text (@p0, @p1... as its values).</summary>
+    Public Function Rows(ByVal sql As String, ByVal ParamArray values() As Object) As List(Of String())
+        Exec("SELECT 1")
+        Dim pars As New List(Of SmartParam)
+        For i As Integer = 0 To values.Length - 1
+            pars.Add(New SmartParam("@p" & i, values(i), System.Data.ParameterDirection.Input))
+        Next
+        Dim result As New List(Of String())
+        Using reader = s_Local.Query(sql, System.Data.CommandBehavior.Default, pars.ToArray())
+            While reader.Read()
+                Dim row(reader.FieldCount - 1) As String
+                For i As Integer = 0 To reader.FieldCount - 1
+                    row(i) = If(reader.IsDBNull(i), "", reader.GetValue(i).ToString().Trim())
+                Next
+                result.Add(row)
+            End While
+        End Using
+        Return result
+    End Function
+
     Private Function Loading(ByVal form As Form) As Boolean
         Dim f = form.GetType().GetField("mbLoading", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
         Return f IsNot Nothing AndAlso CBool(f.GetValue(form))
@@ -98,9 +124,11 @@ Friend Module ReportRun
 
     ''' <summary>
     ''' Starts the listing; once its filter screen has loaded, <paramref name="filter"/> sets it and OK is pressed
-    ''' (if the screen stays open, as after a message of its own, Cancel closes it). Returns the report shown.
+    ''' (if the screen stays open, as after a message of its own, Cancel closes it); <paramref name="shown"/> acts on the
+    ''' designer once it shows the report, <paramref name="dialog"/> on the other dialogs that opens. Returns the report shown.
     ''' </summary>
-    Public Function RunReport(ByVal listing As Action, ByVal filter As Action(Of Form), Optional ByVal shown As Action(Of Form) = Nothing, Optional ByVal saveAs As String = Nothing) As ReportPage
+    Public Function RunReport(ByVal listing As Action, ByVal filter As Action(Of Form), Optional ByVal shown As Action(Of Form) = Nothing, Optional ByVal saveAs As String = Nothing,
+                              Optional ByVal dialog As Action(Of Form) = Nothing) As ReportPage
         Dim page As New ReportPage()
         UiDriver.Run(Function()
                          Dim main As New MainWindow()
@@ -126,6 +154,8 @@ Friend Module ReportRun
                              Dim name = form.Controls.Cast(Of Control)().SelectMany(Function(c) All(c)).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
                              name.Text = saveAs
                              CType(form.AcceptButton, Button).PerformClick()
+                         ElseIf dialog IsNot Nothing AndAlso form.Modal AndAlso form.Name <> "frmReportFilter" Then
+                             dialog(form)
                          ElseIf form.Name = "frmReportFilter" AndAlso Not Loading(form) Then
                              If page.FilterShown Then
                                  UiDriver.Find(Of Button)(form, "cmdCancel").PerformClick()
@@ -140,8 +170,26 @@ Friend Module ReportRun
                              End If
                          End If
                      End Sub, 120000)
+        If Environment.GetEnvironmentVariable("REPORT_DEBUG") IsNot Nothing Then Console.WriteLine("MSGS: " & String.Join(" | ", page.Messages) & " designer=" & (page.Designer IsNot Nothing).ToString())
         Return page
     End Function
+
+    ''' <summary>A control of the filter screen by its name: the filter tabs' pages hold theirs apart from the form's.</summary>
+    Public Function FilterControl(ByVal filter As Form, ByVal name As String) As Object
+        Dim tabs As Object = UiDriver.Find(Of Control)(filter, "tabFilter")
+        For i As Integer = 0 To CInt(tabs.TabPages.Count) - 1
+            Dim found = CType(tabs.TabPages(i), Control).Controls.Find(name, True)
+            If found.Length > 0 Then Return found(0)
+        Next
+        Return UiDriver.Find(Of Control)(filter, name)
+    End Function
+
+    Public Sub Dump(ByVal c As Control, Optional ByVal d As Integer = 0)
+        Console.WriteLine("DUMP " & New String(" "c, d * 2) & c.GetType().Name & " " & c.Name & " [" & c.Text & "] vis=" & c.Visible)
+        For Each ch As Control In c.Controls
+            Dump(ch, d + 1)
+        Next
+    End Sub
 
     Private Function All(ByVal c As Control) As IEnumerable(Of Control)
         Return {c}.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(ch) All(ch)))
