@@ -4,6 +4,9 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# The print tests' printer: the CUPS server that tests/GalraNo.Epm.Components.UI.Tests/printer-setup.sh starts (Mono's
+# printing reads the server from the environment when it first loads, before a test could name it).
+export CUPS_SERVER=127.0.0.1:6310
 dotnet build Enterprise.sln -c Release -m -nologo -v minimal -clp:ErrorsOnly || { echo "build failed"; exit 1; }
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="${packages%/}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"

@@ -98,7 +98,7 @@ Public Class BelraVo
   End Enum
   Public Enum gclsTempTblTypeEnum As Byte
     gcTempTblStandard = 1               ' mmCustomTempTbl: the report-rows table
-    gcTempPracAccntGrpData = 254        ' unique
+    gcTempPracAccntGrpData = 6          ' mmPracticeTempTbl: the practices the report joins (082 Data Maintenance Audit Log)
   End Enum
   ' Another version's names (243 Sql.Financial) for TempTblType: the 134 ReportTempTbls code of each
   ' kind of table (TT_RHD the reason codes, TT_BATCH_CLOSED_BY the users, TT_TEMP the report's rows).
