@@ -2,10 +2,11 @@ Imports GalraNo.Epm.Components.Printer
 
 ' Printer preferences for a document (148's MITAREXPrinter): SetupPrinterForDocument applies the
 ' stored preference that fits the document from the preferences XML that GetPrintingPreferences
-' builds from printer_preference_detail and the printer keeps in XmlPrefs. Here no printer is
-' installed and the EPM database object is not connected (it waits for the SQL Server stand-in), so the preferences are
-' handed over as that XML (children in GetPrintingPreferences' order) and the choice is read back
-' from the printer's document id, specific document id and printer name.
+' builds from printer_preference_detail and the printer keeps in XmlPrefs. The printers named are
+' the local CUPS queues that tests/GalraNo.Epm.Components.UI.Tests/printer-setup.sh makes (a name that
+' is not installed gives way to the installed printer); the preferences are handed over as that XML
+' (children in GetPrintingPreferences' order) and the choice is read back from the printer's document
+' id, specific document id and printer name.
 Public Class PrinterTests
 
     Private Const StandardDocument As String = "64FE3189-0EB7-41D8-9377-62AA08C0BEA8"
@@ -28,7 +29,7 @@ Public Class PrinterTests
     ' over the practice's.
     <Fact>
     Public Sub UsersPreferenceForTheDocumentIsApplied()
-        Dim oPrinter = NewPrinter(Pref(1, StandardDocument, "Front Desk", "U"), Pref(2, "AAA", "Labels", "U"), Pref(3, "AAA", "Billing", "P"))
+        Dim oPrinter = NewPrinter(Pref(1, StandardDocument, "FrontDesk", "U"), Pref(2, "AAA", "Labels", "U"), Pref(3, "AAA", "Billing", "P"))
         oPrinter.SetupPrinterForDocument(6, "AAA")
         Assert.Equal("Labels", oPrinter.PrinterName)
         Assert.Equal("AAA", oPrinter.SpecificDocumentId)
@@ -40,9 +41,9 @@ Public Class PrinterTests
     ' comes before the practice's one for that document, and marks the preferences for a reload.
     <Fact>
     Public Sub UsersStandardPreferenceComesBeforeThePractices()
-        Dim oPrinter = NewPrinter(Pref(1, StandardDocument, "Front Desk", "U"), Pref(2, "AAA", "Billing", "P"))
+        Dim oPrinter = NewPrinter(Pref(1, StandardDocument, "FrontDesk", "U"), Pref(2, "AAA", "Billing", "P"))
         oPrinter.SetupPrinterForDocument(6, "AAA")
-        Assert.Equal("Front Desk", oPrinter.PrinterName)
+        Assert.Equal("FrontDesk", oPrinter.PrinterName)
         Assert.Equal(StandardDocument, oPrinter.SpecificDocumentId)
         Assert.True(oPrinter.PrinterDirty)
     End Sub
@@ -50,7 +51,7 @@ Public Class PrinterTests
     ' Without any user preference, the practice's preference for the specific document applies.
     <Fact>
     Public Sub PracticePreferenceForTheDocumentAppliesWithoutAUserOne()
-        Dim oPrinter = NewPrinter(Pref(1, StandardDocument, "Front Desk", "P"), Pref(2, "AAA", "Billing", "P"))
+        Dim oPrinter = NewPrinter(Pref(1, StandardDocument, "FrontDesk", "P"), Pref(2, "AAA", "Billing", "P"))
         oPrinter.SetupPrinterForDocument(6, "AAA")
         Assert.Equal("Billing", oPrinter.PrinterName)
         Assert.Equal("AAA", oPrinter.SpecificDocumentId)

@@ -45,5 +45,6 @@ CONF
 chmod -R a+rwX $D
 pgrep -f "cupsd -[cC] $D/root/cupsd.conf" >/dev/null 2>&1 || /usr/sbin/cupsd -c $D/root/cupsd.conf -s $D/root/cups-files.conf
 for i in 1 2 3 4 5 6 7 8 9 10; do CUPS_SERVER=127.0.0.1:6310 lpstat -r >/dev/null 2>&1 && break; sleep 1; done
-CUPS_SERVER=127.0.0.1:6310 lpadmin -p EPM -v file:/dev/null -E
-echo "printer-setup.sh: CUPS on 127.0.0.1:6310 with the queue EPM"
+# EPM for the print tests; Labels, Billing and FrontDesk for the printer preference tests (VB8), which choose among them.
+for q in EPM Labels Billing FrontDesk; do CUPS_SERVER=127.0.0.1:6310 lpadmin -p $q -v file:/dev/null -E; done
+echo "printer-setup.sh: CUPS on 127.0.0.1:6310 with the queues EPM, Labels, Billing, FrontDesk"
