@@ -35,6 +35,12 @@ namespace GalraNo.FinancialTransaction.Tests
             return new VendorPayment { VendorProcessor = vendor, CardNumber = "4111111111111111", Amount = "10.00" };
         }
 
+        // Copied by reading and writing: Mono's File.Copy now and then never returns from its native copy here.
+        private void CopyToLocal(string file)
+        {
+            File.WriteAllBytes(Path.Combine(localDirectory, file), File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, file)));
+        }
+
         // The card job: the TransFirst settings file and the plug-in it names (the card-processor stand-in,
         // stubs/CardProcessor) in the local directory, as the program ships them; the stand-in reaches no
         // processor and declines the sale, its void and a credit.
@@ -42,7 +48,7 @@ namespace GalraNo.FinancialTransaction.Tests
         public void CardPaymentVoidAndCreditAreDeclinedByTheProcessor()
         {
             foreach (string file in new[] { "TransFirst.xml", "CardProcessor.dll" })
-                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, file), Path.Combine(localDirectory, file));
+                CopyToLocal(file);
             string declined = ((int)ETCCStatusCodes.mmDeclined).ToString();
             var manager = new VendorManager();
 
@@ -61,7 +67,7 @@ namespace GalraNo.FinancialTransaction.Tests
         public void BadCardNumberIsDeclinedBeforeThePlugIn()
         {
             WriteSettings("TransFirst.xml", "<vendor><filePath>CardProcessor.dll</filePath></vendor>");
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CardProcessor.dll"), Path.Combine(localDirectory, "CardProcessor.dll"));
+            CopyToLocal("CardProcessor.dll");
             var payment = Payment(VendorType.TransFirst);
             payment.CardNumber = "4111111111111112";
 
