@@ -592,7 +592,7 @@ Module modODBC
             Case TransTypeFormat.siDEFAULT, TransTypeFormat.siTEXTPLAIN
                 'do nothing
 
-            Case TransTypeFormat.mmFormatDateBizDocsList    'ccyymmdd to mm/dd/ccyy
+            Case TransTypeFormat.mmFormatDateBizDocsList, TransTypeFormat.mmFormatDate    'ccyymmdd to mm/dd/ccyy
                 If bSwitch Then
                     sItem = Mid(sTemp, 5, 2) & "/" & Mid(sTemp, 7, 2) & "/" & Mid(sTemp, 1, 4)
                     If Trim(sItem) = "//" Then sItem = Nothing
@@ -1013,14 +1013,6 @@ Module modODBC
                 Else
                     sItem = "19" & Mid(sTemp, 7, 2) & "-" & Mid(sTemp, 1, 2) & "-" & Mid(sTemp, 4, 2)
                     Err.Raise(-2147221504, "NGEPMODBC::modODBC", "Internal coding error." & vbCrLf & "This format is no longer supported.")
-                End If
-
-            Case TransTypeFormat.mmFormatDate                               'ccyymmdd to mm/dd/ccyy and back
-                If bSwitch Then
-                    sItem = Mid(sTemp, 5, 2) & "/" & Mid(sTemp, 7, 2) & "/" & Mid(sTemp, 1, 4)
-                    If Trim(sItem) = "//" Then sItem = Nothing
-                Else
-                    sItem = Mid(sTemp, 7, 4) & Mid(sTemp, 1, 2) & Mid(sTemp, 4, 2)
                 End If
 
             Case TransTypeFormat.mmFormatDateTimeTime                       'ccyy-mm-dd hh:mm to h:mm A/P
