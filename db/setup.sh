@@ -1,6 +1,6 @@
 #!/bin/sh
 # Local database for the GalraNo.Data client: PostgreSQL 15 on 127.0.0.1, reached through unixODBC
-# and psqlODBC by the DSN the code names (Interface58UD2). Idempotent; run as root.
+# and psqlODBC by the DSN the code names (Interface58UD2). Each run drops and re-creates the database; run as root.
 set -e
 DSN=Interface58UD2
 DB=interface58ud2
@@ -35,8 +35,10 @@ psql_su() { su postgres -c "psql -p $PORT -v ON_ERROR_STOP=1 -qAt $*"; }
 psql_su "-c \"SELECT 1 FROM pg_roles WHERE rolname='$DBUSER'\"" | grep -q 1 || \
     psql_su "-c \"CREATE ROLE $DBUSER LOGIN PASSWORD '$DBPASS'\""
 psql_su "-c \"ALTER ROLE $DBUSER LOGIN PASSWORD '$DBPASS'\""
-psql_su "-c \"SELECT 1 FROM pg_database WHERE datname='$DB'\"" | grep -q 1 || \
-    psql_su "-c \"CREATE DATABASE $DB OWNER $DBUSER\""
+# Every run starts from a new database, as a new machine would: the old one (and its sessions) goes first.
+psql_su "-c \"SELECT pg_terminate_backend(pid) FROM pg_stat_activity WHERE datname='$DB' AND pid <> pg_backend_pid()\"" >/dev/null
+psql_su "-c \"DROP DATABASE IF EXISTS $DB\""
+psql_su "-c \"CREATE DATABASE $DB OWNER $DBUSER\""
 
 # The DSN (system-wide): driver from /etc/odbcinst.ini.
 tmp=$(mktemp)
@@ -74,7 +76,9 @@ rm -f "$tmp"
 # workstation's folder (error logs).
 WINDOWS_DIR=/var/lib/galrano/windows
 mkdir -p "$WINDOWS_DIR"
-[ -e "$WINDOWS_DIR/NGConfig.INI" ] || cat > "$WINDOWS_DIR/NGConfig.INI" <<INI
+# Written anew on every run (the session writes to it), with the workstation's folder emptied of earlier logs.
+rm -f "$WINDOWS_DIR"/*.log "$WINDOWS_DIR"/*.LOG
+cat > "$WINDOWS_DIR/NGConfig.INI" <<INI
 [Data Sources]
 Source1=NGProd
 [NGProd]
