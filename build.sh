@@ -4,6 +4,8 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# The EPM is a US practice's program: the tests run in the US English culture (money and date text).
+export LANG=en_US.UTF-8
 # The print tests' printer: the CUPS server that tests/GalraNo.Epm.Components.UI.Tests/printer-setup.sh starts (Mono's
 # printing reads the server from the environment when it first loads, before a test could name it).
 export CUPS_SERVER=127.0.0.1:6310

@@ -37,7 +37,10 @@ namespace GalraNo.Data
             m_Concurrency = concurrency;
             DatabaseClient = client;
             m_Table = new DataTable();
-            new DataSet().Tables.Add(m_Table);
+            // The rows are held as the database gives them: the key (for Update) is taken from the schema, but its
+            // unique rule and the text lengths that the ODBC schema reports are not enforced, as a SQL Server data
+            // table loads a query's rows.
+            new DataSet { EnforceConstraints = false }.Tables.Add(m_Table);
             using (DBCommand cmd = client.CreateDBCommand(commandText, m_Parameters))
             {
                 DbDataAdapter adapter = ProviderFactory.CreateDataAdapter(client.DBDriverType);

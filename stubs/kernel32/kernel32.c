@@ -550,3 +550,11 @@ int ProcessIdToSessionId(uint32_t pid, uint32_t *session)
     *session = (uint32_t)s;
     return 1;
 }
+
+/* Closes a kernel object handle. This library hands out no such handles (its file searches end with FindClose),
+ * so any handle given is not an open one: FALSE, as Windows answers for an invalid handle. */
+int CloseHandle(intptr_t h)
+{
+    (void)h;
+    return 0;
+}
