@@ -284,9 +284,8 @@ CheckAttachmentTasksError:
                 .Where = "where task_id = '" & Replace(msTaskID, "'", "''") & "'"
             End With
 
+            iRet = gcMisc.Process(gcODBC.DBTransSingle(vTransType, gcODBCTran))
         End If
-
-        iRet = gcMisc.Process(gcODBC.DBTransSingle(vTransType, gcODBCTran))
 
 CheckInterfaceTaskExit:
         vTransType = Nothing
