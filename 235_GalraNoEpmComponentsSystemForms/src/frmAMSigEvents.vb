@@ -223,28 +223,39 @@ EventErr:
         ' greying rows is skipped and the next statement runs, so a part-built list can still
         ' be shown.
         On Error Resume Next
+        ' Each event's level is that of its stored row (column 2, practice_id): '#SY' system, '#EN' enterprise,
+        ' else the practice's; an event with no stored row is a practice-level one.
+        ReDim maiSigEventSourceType(mcSigEvents.EventMessages.Count - 1)
+        For ctr = 1 To lRow
+            If Trim(vArray(2, ctr)) = "#SY" Then
+                maiSigEventSourceType(CShort(vArray(1, ctr))) = SignificantEventSourceType.SystemLevel
+            ElseIf Trim(vArray(2, ctr)) = "#EN" Then
+                maiSigEventSourceType(CShort(vArray(1, ctr))) = SignificantEventSourceType.EnterpriseLevel
+            End If
+        Next ctr
         With mclstSigEventsAdmin
             .Clear()
             lOnCount = 1
-            ' EventMessages is zero-based, so ctr - 1 is both the sig id written into column 0
-            ' and the index into maiSigEventSourceType. Empty messages get no row.
+            ' EventMessages is keyed by the sig id as text, so ctr - 1 is both the sig id written into
+            ' column 0 (its message read by that key) and the index into maiSigEventSourceType. An id
+            ' with no message, or an empty one, gets no row.
             For ctr = 1 To mcSigEvents.EventMessages.Count
-                If mcSigEvents.EventMessages(ctr - 1).ToString.Length > 0 Then
+                If mcSigEvents.EventMessages.Contains(CStr(ctr - 1)) AndAlso mcSigEvents.EventMessages(CStr(ctr - 1)).ToString.Length > 0 Then
                     Select Case maiSigEventSourceType(ctr - 1)
                         Case SignificantEventSourceType.GLOValuesAdmin, SignificantEventSourceType.VoucherVariables, SignificantEventSourceType.AutoScript, SignificantEventSourceType.ApprovalValueAdmin 'Practice-level events
                             'won't show numeric keyword events in other processes until enterprise 1.0.  Ignore them
-                            If meMode <> SystemFormsSigEventMode.ngSysFormSystemLevelOnly And meMode <> SystemFormsSigEventMode.ngSysFormEntLevelOnlySysAdmin Then .AddItem(ctr - 1 & vbTab & vbTab & mcSigEvents.EventMessages(ctr - 1) & vbTab & "Practice Level", ctr)
+                            If meMode <> SystemFormsSigEventMode.ngSysFormSystemLevelOnly And meMode <> SystemFormsSigEventMode.ngSysFormEntLevelOnlySysAdmin Then .AddItem(ctr - 1 & vbTab & vbTab & mcSigEvents.EventMessages(CStr(ctr - 1)) & vbTab & "Practice Level", ctr)
                         Case SignificantEventSourceType.SystemLevel
                             'show system-wide events to IS extranet group or tech support (held ctrl-alt-delete at logon screen)
                             If meMode = SystemFormsSigEventMode.ngSysFormSystemLevelOnly Then
-                                .AddItem(ctr - 1 & vbTab & vbTab & mcSigEvents.EventMessages(ctr - 1) & vbTab & "System Level", ctr)
+                                .AddItem(ctr - 1 & vbTab & vbTab & mcSigEvents.EventMessages(CStr(ctr - 1)) & vbTab & "System Level", ctr)
                                 If meMode = SystemFormsSigEventMode.ngSysFormSystemLevelOnly Then
                                     .Checked(lOnCount - 1) = True
                                     lOnCount = lOnCount + 1
                                 End If
                             Else
                                 If mcSecurity.CheckOperation(PermPosOperation.ngSigEventsPreferencesSecure) Then
-                                    .AddItem(ctr - 1 & vbTab & vbTab & mcSigEvents.EventMessages(ctr - 1) & vbTab & "System Level", ctr)
+                                    .AddItem(ctr - 1 & vbTab & vbTab & mcSigEvents.EventMessages(CStr(ctr - 1)) & vbTab & "System Level", ctr)
                                     If meMode = SystemFormsSigEventMode.ngSysFormSystemLevelOnly Then
                                         .Checked(lOnCount - 1) = True
                                         lOnCount = lOnCount + 1
@@ -254,7 +265,7 @@ EventErr:
 
                         Case SignificantEventSourceType.EnterpriseLevel
                             'no enterprise level events in system maintenance within the practice management system
-                            If meMode <> SystemFormsSigEventMode.ngSysFormSystemLevelOnly Then .AddItem(ctr - 1 & vbTab & vbTab & mcSigEvents.EventMessages(ctr - 1) & vbTab & "Enterprise Level", ctr)
+                            If meMode <> SystemFormsSigEventMode.ngSysFormSystemLevelOnly Then .AddItem(ctr - 1 & vbTab & vbTab & mcSigEvents.EventMessages(CStr(ctr - 1)) & vbTab & "Enterprise Level", ctr)
 
                     End Select
                     ' Listed events start checked before the saved flags are applied, so an

@@ -120,32 +120,6 @@ Public Class SystemFormsTests
         Return messages
     End Function
 
-    ' The significant events administration at practice level, on the practice's saved row: the list of events is
-    ' built from each event's level (practice, enterprise or system), which no file of the part fills
-    ' (frmAMSigEvents.maiSigEventSourceType), so it lists no event; the practice's row stays as it was.
-    <Fact>
-    Public Sub SigEventsAdministrationListsNoEventWithoutTheEventLevels()
-        Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
-            s.Exec("DELETE FROM sig_events_admin WHERE practice_id = @p0", PracticeId)
-            s.Exec("INSERT INTO sig_events_admin (practice_id, sig_id, active_ind) VALUES (@p0, '1', 'N')", PracticeId)
-            s.Open()
-            Try
-                Dim oForms = NewSystemForms(s, 14)
-                oForms.Mode = SystemFormsSigEventMode.ngSysFormPracticeLevelOnly
-                Dim rows As Integer = -1
-                Dim messages = Open(oForms, Sub(form)
-                                                rows = CInt(CallByName(Member(form, "mclstSigEventsAdmin"), "ListCount", CallType.Get))
-                                                CType(Member(form, "cmdCancel"), Button).PerformClick()
-                                            End Sub)
-                Assert.Empty(messages)
-                Assert.Equal(0, rows)
-                Assert.Equal("N", s.Value("SELECT active_ind FROM sig_events_admin WHERE practice_id = @p0 AND sig_id = '1'", PracticeId))
-            Finally
-                s.Exec("DELETE FROM sig_events_admin WHERE practice_id = @p0", PracticeId)
-            End Try
-        End Using
-    End Sub
-
     ' The About box shows the installed EPM version, the signed-on user and the user's groups from the database.
     <Fact>
     Public Sub AboutShowsTheVersionAndTheSignedOnUser()
