@@ -213,12 +213,13 @@ ALTER TABLE patient_medication ADD COLUMN IF NOT EXISTS rx_quantity varchar(20);
 ALTER TABLE patient_medication ADD COLUMN IF NOT EXISTS gcn_seqno integer;
 ALTER TABLE erx_provider_mstr ADD COLUMN IF NOT EXISTS lanteto_enroll_date timestamp;
 
--- A patient's appointments (the renewal screen shows the next one).
+-- A patient's appointments (the renewal screen shows the next one); the day is yyyymmdd text, as the EPM and the
+-- portal read it.
 CREATE TABLE IF NOT EXISTS appointments (
     appt_id      uuid          NOT NULL PRIMARY KEY,
     person_id    uuid          NOT NULL,
     practice_id  varchar(4)    NOT NULL,
-    appt_date    timestamp     NOT NULL,
+    appt_date    varchar(8)    NOT NULL,
     delete_ind   char(1)       DEFAULT 'N'
 );
 ALTER TABLE drug_mstr ADD COLUMN IF NOT EXISTS dea_id integer;

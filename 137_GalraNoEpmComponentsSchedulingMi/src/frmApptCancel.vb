@@ -478,7 +478,7 @@ Partial Friend Class frmApptCancel
 				"' and e.practice_id = '" & SqlText(mcMisc.PracticeID) & _
 				"' and appt_id = '" & SqlText(msApptID) & _
 				"' and e.event_id = ap.event_id "
-			.FormatCol(1) = CType(1013, GalraNo.Epm.Components.Odbc.TransTypeFormat)
+			.FormatCol(1) = CType(1002, GalraNo.Epm.Components.Odbc.TransTypeFormat)
 			.FormatCol(2) = CType(1000, GalraNo.Epm.Components.Odbc.TransTypeFormat)
 			.VarFormat(2) = CType(14, GalraNo.Epm.Components.Odbc.TransTypeFormat)
 			.VarFormat(3) = CType(14, GalraNo.Epm.Components.Odbc.TransTypeFormat)
@@ -512,7 +512,7 @@ Partial Friend Class frmApptCancel
                     "and (a.cancel_ind IS NULL or a.cancel_ind <> 'Y') " & _
                     "and appt_kept_ind <> 'Y' "
                 .OrderBy = "order by a.appt_date"
-                .FormatCol(1) = CType(13, GalraNo.Epm.Components.Odbc.TransTypeFormat)
+                .FormatCol(1) = CType(2, GalraNo.Epm.Components.Odbc.TransTypeFormat)
                 .FormatCol(2) = CType(14, GalraNo.Epm.Components.Odbc.TransTypeFormat)
             End With
 			liCount = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, masSQLData, miNumCols, mlNumRows))
@@ -562,7 +562,7 @@ Partial Friend Class frmApptCancel
                 ' so unlinked rows would otherwise be dropped.
                 If msApptLinkID <> vbNullString Then .Where = .Where & "and (appt_link_id <> '" & SqlText(msApptLinkID) & "' or appt_link_id is null)"
                 .OrderBy = "order by a.appt_date, a.begintime"
-                .FormatCol(1) = CType(13, GalraNo.Epm.Components.Odbc.TransTypeFormat)
+                .FormatCol(1) = CType(2, GalraNo.Epm.Components.Odbc.TransTypeFormat)
                 .FormatCol(2) = CType(14, GalraNo.Epm.Components.Odbc.TransTypeFormat)
             End With
 
