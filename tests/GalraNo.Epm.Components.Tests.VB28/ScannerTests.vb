@@ -270,10 +270,13 @@ Public Class ScannerTests
 
     ' Storing a new patient picture (on the database, behind the licence check) makes a new image ID, then writes
     ' the file through the database object's binary write, which keeps the file in its image cache under the temp
-    ' folder's upper-cased path (a Windows folder name): here paths keep their case, so the write fails. The failure
-    ' is shown, the person is not linked and False is returned, the new ID staying in ImageID1.
+    ' folder's upper-cased path (a Windows folder name): with a temp folder whose name is lower case (/tmp) the
+    ' upper-cased path names no folder, so the write fails. The failure is shown, the person is not linked and False
+    ' is returned, the new ID staying in ImageID1. (ScannerIssue44Tests: the upper-case temp folder the EPM's start names.)
     <Fact>
     Public Sub StoringANewPictureStopsAtTheImageCache()
+        Dim previous As String = Environment.GetEnvironmentVariable("TMPDIR")
+        Environment.SetEnvironmentVariable("TMPDIR", "/tmp/")
         Using s As New EpmSession(94403, "9443", "94403")
             Person(s, False)
             s.Exec("UPDATE person SET image_id = NULL WHERE person_id = @p0", PersonId)
@@ -302,6 +305,7 @@ Public Class ScannerTests
             Finally
                 IO.File.Delete(file)
                 Person(s, True)
+                Environment.SetEnvironmentVariable("TMPDIR", previous)
             End Try
         End Using
     End Sub
