@@ -17,8 +17,9 @@ namespace GalraNo.EMR.Data
         /// <summary>The date of the patient's next appointment in the practice; DateTime.MinValue when there is none.</summary>
         public DateTime GetNextAppointmentDate(string personId, string practiceId)
         {
+            // appt_date is the day as yyyymmdd text.
             return Date("SELECT MIN(appt_date) AS d FROM appointments WHERE person_id = @person_id AND practice_id = @practice_id "
-                + "AND appt_date > CURRENT_TIMESTAMP AND COALESCE(delete_ind, 'N') = 'N'", personId, practiceId);
+                + "AND appt_date > CONVERT(varchar(8), GETDATE(), 112) AND COALESCE(delete_ind, 'N') = 'N'", personId, practiceId);
         }
 
         private static DateTime Date(string sql, string personId, string practiceId)
@@ -29,7 +30,10 @@ namespace GalraNo.EMR.Data
             using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
             using (SmartDataTable table = new SmartDataTable(sql, client, new SmartParam("@person_id", person), new SmartParam("@practice_id", practiceId)))
             {
-                return table.Count == 0 || table[0]["d"].IsNull ? DateTime.MinValue : table[0]["d"].GetDateTime();
+                if (table.Count == 0 || table[0]["d"].IsNull)
+                    return DateTime.MinValue;
+                object d = table[0]["d"].GetValue();
+                return d is string ? DateTime.ParseExact((string)d, "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) : table[0]["d"].GetDateTime();
             }
         }
     }

@@ -120,6 +120,11 @@ CREATE OR REPLACE FUNCTION datediff(part text, a timestamp, b timestamp) RETURNS
         ELSE b::date - a::date END)::integer
 $$;
 
+-- A day kept as text (appointments.appt_date, yyyymmdd) against a time, as SQL Server converts it.
+CREATE OR REPLACE FUNCTION datediff(part text, a text, b timestamp) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS $$
+    SELECT datediff(part, a::timestamp, b)
+$$;
+
 CREATE OR REPLACE FUNCTION datepart(part text, d timestamp) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS $$
     SELECT (CASE tsql_datepart_name(part)
         WHEN 'year' THEN extract(year FROM d) WHEN 'quarter' THEN extract(quarter FROM d)

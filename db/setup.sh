@@ -90,6 +90,10 @@ INI
 # 110's significant-event log names the file in lower case.
 ln -sf NGConfig.INI "$WINDOWS_DIR/ngconfig.ini"
 
+# The EPM's temp folder: 170 upper-cases its image cache path whole (as Windows paths have no case), so the
+# temp folder that the EPM start names (TMPDIR) is one whose name is upper case.
+mkdir -p /GALRANO/TEMP && chmod 1777 /GALRANO/TEMP
+
 # Schema files, in name order, as the database owner.
 for f in "$HERE"/*.sql; do
     [ -e "$f" ] || continue

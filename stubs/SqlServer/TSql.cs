@@ -81,6 +81,8 @@ namespace SqlServer
             Names(t, sessionValue);
             Exec(t);
             DeleteWithoutFrom(t);
+            InsertWithoutInto(t);
+            SelectListAliases(t);
             UpdateFrom(t);
             Functions(t);
             Top(t);
@@ -541,6 +543,61 @@ namespace SqlServer
                 int n = Next(t, i + 1);
                 if (n >= 0 && (t[n].Kind == K.Word || t[n].Kind == K.QIdent) && !t[n].Is("FROM"))
                     t[i] = new Tok(K.Word, t[i].Text + " FROM");
+            }
+        }
+
+        /// <summary>"INSERT t (...) VALUES|SELECT ...": T-SQL's INTO is optional, PostgreSQL's is not.</summary>
+        private static void InsertWithoutInto(List<Tok> t)
+        {
+            for (int i = 0; i < t.Count; i++)
+            {
+                int p = Prev(t, i - 1);
+                if (!t[i].Is("INSERT") || p >= 0 && t[p].Kind != K.Semi)
+                    continue;
+                int n = Next(t, i + 1);
+                if (n >= 0 && (t[n].Kind == K.Word || t[n].Kind == K.QIdent) && !t[n].Is("INTO"))
+                    t[i] = new Tok(K.Word, t[i].Text + " INTO");
+            }
+        }
+
+        /// <summary>A select list's "name = expression" (T-SQL's column alias) is "expression AS name".</summary>
+        private static void SelectListAliases(List<Tok> t)
+        {
+            for (int i = 0; i < t.Count; i++)
+            {
+                if (!t[i].Is("SELECT"))
+                    continue;
+                int item = Next(t, i + 1), depth = 0;
+                for (int j = item; j >= 0 && j < t.Count; j++)
+                {
+                    if (t[j].Kind == K.LParen) depth++;
+                    else if (t[j].Kind == K.RParen && --depth < 0) break;
+                    if (depth != 0) continue;
+                    if (t[j].Kind == K.Semi || t[j].Is("FROM") || t[j].Is("INTO") || t[j].Is("SELECT") && j != i) break;
+                    if (t[j].Kind == K.Comma) { item = Next(t, j + 1); continue; }
+                    if (j != item || (t[j].Kind != K.Word || t[j].Text.StartsWith("@")) && t[j].Kind != K.QIdent) continue;
+                    int eq = Next(t, j + 1);
+                    if (eq < 0 || t[eq].Kind != K.Op || t[eq].Text != "=")
+                        continue;
+                    int end = eq + 1, d = 0;
+                    for (; end < t.Count; end++)
+                    {
+                        if (t[end].Kind == K.LParen) d++;
+                        else if (t[end].Kind == K.RParen && --d < 0) break;
+                        else if (d == 0 && (t[end].Kind == K.Comma || t[end].Kind == K.Semi || t[end].Is("FROM") || t[end].Is("INTO"))) break;
+                    }
+                    while (end > eq + 1 && t[end - 1].Kind == K.Space) end--;
+                    var moved = t.GetRange(eq + 1, end - eq - 1);
+                    while (moved.Count > 0 && moved[0].Kind == K.Space) moved.RemoveAt(0);
+                    Tok name = t[j];
+                    t.RemoveRange(j, end - j);
+                    moved.Add(new Tok(K.Space, " "));
+                    moved.Add(new Tok(K.Word, "AS"));
+                    moved.Add(new Tok(K.Space, " "));
+                    moved.Add(name);
+                    t.InsertRange(j, moved);
+                    j += moved.Count - 1;
+                }
             }
         }
 
