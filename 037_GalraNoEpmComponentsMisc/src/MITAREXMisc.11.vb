@@ -70,8 +70,8 @@ Public Enum ClaimTypeEnum
 	' The secondary paper claim and the other claim type the business model compares payers with (113).
 	ctHCFASecondary = 26
 	cueNGOther = 27
-    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
-    ngClaimMSPPIP = 9801
+    ' The insurance screens' (060 Insurance) name for the Medicare claim type, whose payers take an MSP reason.
+    ngClaimMSPPIP = ngClaimTypeMedicarePartB
     ' The claim type the encounter payer (139) maps payers by; none above is plain Medicare.
     Medicare = 13901
 End Enum
@@ -323,8 +323,8 @@ Public Enum InsuranceTypeEnum
 	ngInsTypeMedicareSecVeteransAdmin = 22
 	ngInsTypeMedicareSecDisabledBene = 23
 	ngInsTypeMedicareSecOtherLiability = 24
-    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
-    ngInsTypeMedicare = 9801
+    ' The insurance screens' (060 Insurance) name for the Medicare insurance type, whose policies take a Medigap id.
+    ngInsTypeMedicare = ngInsTypeMedicarePartB
 End Enum
 
 Public Enum LocaleConstants

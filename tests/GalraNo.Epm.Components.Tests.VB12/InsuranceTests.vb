@@ -107,34 +107,6 @@ Public Class InsuranceTests
         End Using
     End Sub
 
-    ' Adding a patient's insurance: the maintenance screen opens and its load compares the payer's claim type with the
-    ' MSP PIP claim type (ClaimTypeEnum.ngClaimMSPPIP), whose code no file holds (154's ClaimType has no case for it
-    ' and throws), so the screen reports its load error and closes; nothing is saved.
-    <Fact>
-    Public Sub InsuranceMaintenanceStopsAtTheClaimTypeNoFileHolds()
-        Using s As New EpmSession("9372")
-            Dim person = Guid.NewGuid().ToString().ToUpper()
-            Dim payer = Guid.NewGuid().ToString().ToUpper()
-            Try
-                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9372001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
-                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Zebra Mutual 9372', 'CI')", payer)
-                Dim oIns As New ZENREROInsurance(s.Misc, s.ODBC, s.EventSettings, s.PlayBook, s.Security, s.License, s.SigEvents)
-                oIns.Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceNew
-                oIns.EnterpriseID = s.EnterpriseId
-                oIns.PracticeID = s.PracticeId
-                oIns.User = s.UserId
-                oIns.PersonID = person
-                oIns.PayerID = payer
-                Dim messages = EpmSession.Messages(Sub() oIns.Go(), Sub(form) form.Close(), Function(text) If(text.Contains("save your changes"), "No", Nothing))
-                Assert.Contains("An error has occurred while loading Insurance Maintenance.  Please contact technical support.", messages)
-                Assert.Null(s.Value("SELECT person_payer_id FROM person_payer WHERE person_id = @p0", person))
-            Finally
-                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
-                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
-            End Try
-        End Using
-    End Sub
-
     ' Encounter lookup: an insurance search needs the person, and a mode it does not know is
     ' refused; both show only the incorrect-parameters message and select nothing.
     <Fact>

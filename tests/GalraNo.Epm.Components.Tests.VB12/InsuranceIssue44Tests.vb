@@ -1,0 +1,156 @@
+Imports GalraNo.[Shared].Insurance
+
+' Insurance maintenance (060) saving a patient's insurance, started as the person screens start it (ZENREROInsurance
+' with the session objects of the EPM start): the save runs 060's person payer procedures (db/470).
+Public Class InsuranceIssue44Tests
+
+    ' A control of the form by its member's name (the tab control keeps some controls out of the form's own list).
+    Private Shared Function Member(ByVal form As Form, ByVal name As String) As Control
+        Const all As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+        Dim p = form.GetType().GetProperty(name, all)
+        Return CType(If(p IsNot Nothing, p.GetValue(form), form.GetType().GetField(name, all).GetValue(form)), Control)
+    End Function
+
+    Private Shared Function Insurance(ByVal s As EpmSession, ByVal mode As ZENREROInsurance.InsuranceMaintenanceMode,
+                                      ByVal person As String, ByVal payer As String) As ZENREROInsurance
+        Dim oIns As New ZENREROInsurance(s.Misc, s.ODBC, s.EventSettings, s.PlayBook, s.Security, s.License, s.SigEvents)
+        oIns.Mode = mode
+        oIns.EnterpriseID = s.EnterpriseId
+        oIns.PracticeID = s.PracticeId
+        oIns.User = s.UserId
+        oIns.PersonID = person
+        oIns.PayerID = payer
+        Return oIns
+    End Function
+
+    ' Runs the screen: the first time it is open, the policy number is typed and the screen is left by OK or by closing
+    ' it (whose question whether to save is answered Yes); a later window is closed.
+    Private Shared Sub ChangePolicy(ByVal oIns As ZENREROInsurance, ByVal policy As String, ByVal byClosing As Boolean)
+        Dim done As Boolean = False
+        EpmSession.Messages(Sub() oIns.Go(),
+            Sub(form)
+                If done Then
+                    form.Close()
+                    Return
+                End If
+                done = True
+                Member(form, "txtPolicyNbr").Text = policy
+                If byClosing Then form.Close() Else UiDriver.Find(Of Button)(form, "cmdOK").PerformClick()
+            End Sub, Function(text) If(text = "Do you want to save your changes?", "Yes", Nothing))
+    End Sub
+
+    ' A patient's policy changed in insurance maintenance and OK pressed: the new policy number is saved and the
+    ' screen reports the save.
+    <Fact>
+    Public Sub ChangedPolicyIsSavedOnOk()
+        Using s As New EpmSession("9441")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Dim personPayer = Guid.NewGuid().ToString().ToUpper()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9441001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Zebra Mutual 9441', 'CI')", payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Zebra Mutual 9441', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
+                Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify, person, payer)
+                oIns.PersonPayerID = personPayer
+                ChangePolicy(oIns, "POL2", False)
+                Assert.Equal(3011, oIns.Status)
+                Assert.Equal("POL2 " & s.UserId, s.Value("SELECT policy_nbr || ' ' || modified_by FROM person_payer WHERE person_payer_id = @p0", personPayer))
+            Finally
+                s.Exec("DELETE FROM practice_payers_person WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM person_payer WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
+    End Sub
+
+    ' Closing the screen after a change and answering Yes to saving runs the same save from the form's closing (where
+    ' the save stopped with a NullReferenceException while its procedure was missing).
+    <Fact>
+    Public Sub ChangedPolicyIsSavedWhenTheScreenIsClosed()
+        Using s As New EpmSession("9443")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Dim personPayer = Guid.NewGuid().ToString().ToUpper()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9443001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Zebra Mutual 9443', 'CI')", payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Zebra Mutual 9443', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
+                Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify, person, payer)
+                oIns.PersonPayerID = personPayer
+                ChangePolicy(oIns, "POL3", True)
+                Assert.Equal("POL3", s.Value("SELECT policy_nbr FROM person_payer WHERE person_payer_id = @p0", personPayer))
+            Finally
+                s.Exec("DELETE FROM practice_payers_person WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM person_payer WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
+    End Sub
+
+    ' A new insurance for a Medicare payer (claim and insurance type MB): the screen offers the MSP reason and the
+    ' Medigap id that Medicare insurance takes, and OK adds the patient's insurance with them.
+    <Fact>
+    Public Sub NewMedicareInsuranceIsAddedWithItsMedigapId()
+        Using s As New EpmSession("9442")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9442001', @p1, @p2, 'Payne', 'Ann', '19500101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type, ins_type) VALUES (@p0, 'Medicare 9442', 'MB', 'MB')", payer)
+                Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceNew, person, payer)
+                Dim offered As Boolean() = Nothing
+                Dim done As Boolean = False
+                EpmSession.Messages(Sub() oIns.Go(),
+                    Sub(form)
+                        If done Then
+                            form.Close()
+                            Return
+                        End If
+                        done = True
+                        offered = New Boolean() {Member(form, "cboMSP").Visible, Member(form, "txtMediGap").Visible}
+                        Member(form, "txtPolicyNbr").Text = "1EG4TE5MK72"
+                        Member(form, "txtMediGap").Text = "MG1"
+                        UiDriver.Find(Of Button)(form, "cmdOK").PerformClick()
+                    End Sub)
+                Assert.Equal(New Boolean() {True, True}, offered)
+                Assert.Equal(3011, oIns.Status)
+                Assert.Equal(oIns.PersonPayerID & " 1EG4TE5MK72 MG1 MB",
+                             s.Value("SELECT person_payer_id || ' ' || policy_nbr || ' ' || medigap_id_nbr || ' ' || claim_type FROM person_payer WHERE person_id = @p0", person))
+            Finally
+                s.Exec("DELETE FROM practice_payers_person WHERE person_payer_id IN (SELECT person_payer_id FROM person_payer WHERE person_id = @p0)", person)
+                s.Exec("DELETE FROM person_payer WHERE person_id = @p0", person)
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
+    End Sub
+
+    ' A payer of another claim type (commercial) is not offered the Medicare MSP reason nor the Medigap id.
+    <Fact>
+    Public Sub CommercialInsuranceIsNotOfferedTheMedicareFields()
+        Using s As New EpmSession("9444")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9444001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type, ins_type) VALUES (@p0, 'Zebra Mutual 9444', 'CI', 'C1')", payer)
+                Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceNew, person, payer)
+                Dim offered As Boolean() = Nothing
+                EpmSession.Messages(Sub() oIns.Go(),
+                    Sub(form)
+                        If offered Is Nothing Then offered = New Boolean() {Member(form, "cboMSP").Visible, Member(form, "txtMediGap").Visible}
+                        form.Close()
+                    End Sub, Function(text) If(text = "Do you want to save your changes?", "No", Nothing))
+                Assert.Equal(New Boolean() {False, False}, offered)
+                Assert.Null(s.Value("SELECT person_payer_id FROM person_payer WHERE person_id = @p0", person))
+            Finally
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
+    End Sub
+
+End Class
