@@ -224,3 +224,8 @@ BEGIN
     po_result_message := '';
 END
 $$ LANGUAGE plpgsql;
+
+-- 113 business model: a discount transaction keeps its spread percent and level, which re-prorating an encounter
+-- (139's payer change) reads to reapply the encounter's discounts.
+ALTER TABLE transactions ADD COLUMN IF NOT EXISTS disc_spread_percent varchar;
+ALTER TABLE transactions ADD COLUMN IF NOT EXISTS disc_level varchar(1);
