@@ -229,3 +229,31 @@ $$ LANGUAGE plpgsql;
 -- (139's payer change) reads to reapply the encounter's discounts.
 ALTER TABLE transactions ADD COLUMN IF NOT EXISTS disc_spread_percent varchar;
 ALTER TABLE transactions ADD COLUMN IF NOT EXISTS disc_level varchar(1);
+
+-- 100 eligibility and referral: the real-time server's settings (the database's id there, its batch size; 164's RT
+-- client reads the server address, login and proxy).
+CREATE TABLE IF NOT EXISTS rts_info (
+    database_id          varchar(36),
+    max_trans_per_batch  integer,
+    url                  varchar(255),
+    user_name            varchar(60),
+    password             varchar(60),
+    proxy_address        varchar(255),
+    proxy_user_name      varchar(60),
+    proxy_password       varchar(60)
+);
+-- A batch's submission, with what it sent and what went wrong (100's batch eligibility, 033's polling).
+CREATE TABLE IF NOT EXISTS elig_ref_submit_xref (
+    practice_id        varchar(4),
+    submit_id          varchar(36),
+    submit_status      varchar(1),
+    batch_id           varchar(36),
+    error_description  varchar(255),
+    polling_status     varchar(1),
+    nbr_sent           integer,
+    nbr_erred          integer,
+    temp_db_name       varchar(128),
+    batch_cnt          integer,
+    create_timestamp   timestamp DEFAULT now(),
+    row_timestamp      timestamp DEFAULT now()
+);
