@@ -257,3 +257,7 @@ CREATE TABLE IF NOT EXISTS elig_ref_submit_xref (
     create_timestamp   timestamp DEFAULT now(),
     row_timestamp      timestamp DEFAULT now()
 );
+
+-- 178 payment processing: a card sale's row is stamped when it is written (a second submit of the same payment finds
+-- it by that stamp).
+ALTER TABLE etransactions ADD COLUMN IF NOT EXISTS create_timestamp timestamp DEFAULT now();
