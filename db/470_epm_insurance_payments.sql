@@ -261,3 +261,66 @@ CREATE TABLE IF NOT EXISTS elig_ref_submit_xref (
 -- 178 payment processing: a card sale's row is stamped when it is written (a second submit of the same payment finds
 -- it by that stamp).
 ALTER TABLE etransactions ADD COLUMN IF NOT EXISTS create_timestamp timestamp DEFAULT now();
+
+-- T-SQL's ISNUMERIC, which the next batch and batch group numbers are taken with: 1 for text that reads as a number,
+-- else 0.
+CREATE OR REPLACE FUNCTION isnumeric(text) RETURNS integer LANGUAGE sql IMMUTABLE AS
+    $$SELECT CASE WHEN $1 ~ '^\s*[-+]?([0-9]+\.?[0-9]*|\.[0-9]+)([eE][-+]?[0-9]+)?\s*$' THEN 1 ELSE 0 END$$;
+
+-- 113 business model: payment batches (batches) and their groups (batch_groups) of a practice, by date and number, as
+-- an account payment (001's CreateAccountPayment) finds or makes them and the batch screens list them. A batch is
+-- posted once posted_date (yyyymmdd text, blank while unposted) is set, as 235's practice closing reads it.
+CREATE TABLE IF NOT EXISTS batch_groups (
+    practice_id       varchar(4),
+    batch_group_date  timestamp,
+    batch_group_nbr   varchar(10)
+);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS enterprise_id varchar(5);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS description varchar(40);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS batch_cnt integer;
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS batch_items_cnt integer;
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS batch_group_paid_amt numeric(19,2);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS batch_group_adj_amt numeric(19,2);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS def_tracking_desc_40 varchar(40);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS def_tran_date timestamp;
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS def_adjudication_date timestamp;
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS bbp_post_ind char(1);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS posted_date varchar(8);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS posted_by integer;
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS deleted_by integer;
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS delete_date varchar(8);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS delete_ind char(1);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS batch_status varchar(2);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS ent_batch_date timestamp;
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS ent_batch_nbr varchar(10);
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS create_timestamp timestamp DEFAULT now();
+ALTER TABLE batch_groups ADD COLUMN IF NOT EXISTS row_timestamp timestamp DEFAULT now();
+CREATE TABLE IF NOT EXISTS batches (
+    practice_id  varchar(4),
+    batch_nbr    varchar(10),
+    batch_date   timestamp
+);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS posted_date varchar(8);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS delete_ind char(1);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS enterprise_id varchar(5);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS batch_group_date timestamp;
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS batch_group_nbr varchar(10);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS description varchar(40);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS batch_type varchar(1);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS batch_owner integer;
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS billed_amt numeric(19,2);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS approved_amt numeric(19,2);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS paid_amt numeric(19,2);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS adj_amt numeric(19,2);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS def_tracking_desc_40 varchar(40);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS def_tran_date timestamp;
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS def_adjudication_date timestamp;
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS eob_batch_id varchar(36);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS posted_by integer;
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS deleted_by integer;
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS delete_date varchar(8);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS batch_status varchar(2);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS ent_batch_date timestamp;
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS ent_batch_nbr varchar(10);
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS create_timestamp timestamp DEFAULT now();
+ALTER TABLE batches ADD COLUMN IF NOT EXISTS row_timestamp timestamp DEFAULT now();
