@@ -324,3 +324,23 @@ ALTER TABLE batches ADD COLUMN IF NOT EXISTS ent_batch_date timestamp;
 ALTER TABLE batches ADD COLUMN IF NOT EXISTS ent_batch_nbr varchar(10);
 ALTER TABLE batches ADD COLUMN IF NOT EXISTS create_timestamp timestamp DEFAULT now();
 ALTER TABLE batches ADD COLUMN IF NOT EXISTS row_timestamp timestamp DEFAULT now();
+
+-- Approval tasks (task_mstr) that hold a payment transaction (task_trans_approval_xref, with the amount awaiting
+-- approval) or an encounter (task_enc_approval_xref): 036 reads them before 194 recalculates an encounter, and 211's
+-- task actions read and clear them.
+CREATE TABLE IF NOT EXISTS task_trans_approval_xref (
+    task_id        varchar(36),
+    practice_id    varchar(4),
+    trans_id       uuid,
+    source_id      uuid,
+    person_id      uuid,
+    approval_amt   numeric(19,2),
+    row_timestamp  timestamp DEFAULT now()
+);
+CREATE TABLE IF NOT EXISTS task_enc_approval_xref (
+    task_id        varchar(36),
+    practice_id    varchar(4),
+    enc_id         uuid,
+    person_id      uuid,
+    row_timestamp  timestamp DEFAULT now()
+);
