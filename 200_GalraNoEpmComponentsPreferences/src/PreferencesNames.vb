@@ -30,9 +30,11 @@ Friend Module PreferencesNames
     ' Column formats of the enterprise preferences' numeric columns (new values in Short's range, as
     ' FormatCol keeps a Short; DBFormat's default case handles them). The database layer reads a
     ' format's last three digits as the base format, so these end in three digits no format has.
+    ' The columns written with no delimiter (the external system's id and the two pricing region
+    ' libraries, none chosen) take no quoted empty value: a blank is written as NULL.
     Friend Const clsTTFLoNumber As TransTypeFormat = CType(20901, TransTypeFormat)
     Friend Const clsTTFNumNoComma As TransTypeFormat = CType(20902, TransTypeFormat)
-    Friend Const clsTTFNoDelim As TransTypeFormat = CType(20903, TransTypeFormat)
+    Friend Const clsTTFNoDelim As TransTypeFormat = TransTypeFormat.NullIfEmpty
     Friend Const clsTTFNoDelimAndNumeric As TransTypeFormat = CType(20904, TransTypeFormat)
 
 End Module

@@ -129,10 +129,9 @@ Public Class PreferencesTests
         End Using
     End Sub
 
-    ' The enterprise's preferences are read into the screen; the load then stops at the card-processing grid's
-    ' load, which no file of the part holds, before the screen can be saved.
+    ' The enterprise's preferences are read into the screen, which loads to its end (its card-processing grid too).
     <Fact>
-    Public Sub EnterprisePreferencesAreReadAndStopAtTheCardProcessingLoad()
+    Public Sub EnterprisePreferencesAreRead()
         Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
             s.Exec("UPDATE enterprise_prefs SET self_pay_description = 'Cash patient' WHERE enterprise_id = @p0", EnterpriseId)
             s.Open()
@@ -144,8 +143,7 @@ Public Class PreferencesTests
                      CType(Member(form, "cmdCancel"), Button).PerformClick()
                  End Sub, eventError)
             Assert.Equal("Cash patient", label)
-            Assert.IsType(Of NotSupportedException)(eventError)
-            Assert.Contains("MMLoadCCProcessor", eventError.Message)
+            Assert.Null(eventError)
         End Using
     End Sub
 
