@@ -25,7 +25,7 @@ Public Class PaymentProcessingIssue44Tests
     ' told the card's sale was authorized and the etran is marked so, and no second sale row is written.
     <Fact>
     Public Sub SecondSubmitOfASoldPaymentIsRefused()
-        Using s As New EpmSession("9450")
+        Using s As New EpmSession("9550")
             Dim payment = Guid.NewGuid().ToString().ToUpper()
             Try
                 s.Exec("INSERT INTO etransactions (et_trans_id, practice_id, trans_id, tran_type, etran_amt) VALUES (@p0, @p1, @p2, 'S', 25.50)", Guid.NewGuid().ToString().ToUpper(), s.PracticeId, payment)
@@ -44,7 +44,7 @@ Public Class PaymentProcessingIssue44Tests
     ' chosen none is told so and nothing is sent or written.
     <Fact>
     Public Sub FirstSubmitGoesOnToThePracticesProcessor()
-        Using s As New EpmSession("9451")
+        Using s As New EpmSession("9551")
             Dim payment = Guid.NewGuid().ToString().ToUpper()
             Dim etran = CardSale(s, payment)
             Dim messages = EpmSession.Messages(Sub() Call New MITAREXProcessEtran(s.Misc, s.ODBC, s.SigEvents).WebSvcPost(etran))

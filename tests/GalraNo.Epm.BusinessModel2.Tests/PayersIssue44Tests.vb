@@ -7,19 +7,19 @@ Public Class PayersIssue44Tests
     ' bill-with-primary setting (the insured's first and last name are one column of the load).
     <Fact>
     Public Sub EncounterPayerIsLoadedWithItsOrderClaimTypeAndPractice()
-        Using s As New EpmSession("9446")
+        Using s As New EpmSession("9546")
             Dim person = Guid.NewGuid().ToString().ToUpper()
             Dim account = Guid.NewGuid().ToString().ToUpper()
             Dim encounter = Guid.NewGuid().ToString().ToUpper()
             Dim payer = Guid.NewGuid().ToString().ToUpper()
             Dim personPayer = Guid.NewGuid().ToString().ToUpper()
             Try
-                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9446001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
-                s.Exec("INSERT INTO accounts (acct_id, acct_nbr, guar_id, guar_type, practice_id) VALUES (@p0, '9446', @p1, 'P', @p2)", account, person, s.PracticeId)
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9546001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO accounts (acct_id, acct_nbr, guar_id, guar_type, practice_id) VALUES (@p0, '9546', @p1, 'P', @p2)", account, person, s.PracticeId)
                 s.Exec("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, billable_timestamp, billable_timestamp_tz, enc_status, billable_ind, guar_id, guar_type) VALUES (@p0, @p1, @p2, @p3, 7, now(), now(), 0, 'U', 'Y', @p3, 'P')", encounter, s.EnterpriseId, s.PracticeId, person)
-                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Test Health Plan 9446', 'CI')", payer)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Test Health Plan 9546', 'CI')", payer)
                 s.Exec("INSERT INTO practice_payers (practice_id, payer_id, bill_with_primary_ind) VALUES (@p0, @p1, 'Y')", s.PracticeId, payer)
-                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Test Health Plan 9446', '1', @p3, 'Y', 'POL9446')", personPayer, person, payer, s.PracticeId)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Test Health Plan 9546', '1', @p3, 'Y', 'POL9546')", personPayer, person, payer, s.PracticeId)
                 s.Exec("INSERT INTO encounter_payer (enc_id, person_payer_id, payer_id, cob, practice_id, person_id, insured_person_id) VALUES (@p0, @p1, @p2, 2, @p3, @p4, @p4)", encounter, personPayer, payer, s.PracticeId, person)
                 Call New MITAREXBizModel().InitCom(s.Misc, s.ODBC, s.PlayBook, s.Security, s.License, s.SigEvents, Nothing)
                 Dim loaded As Boolean
@@ -36,7 +36,7 @@ Public Class PayersIssue44Tests
                     End Sub)
                 Assert.True(loaded)
                 Dim oPayer As MITAREXPayer = oEncounter.Payers.Item(personPayer)
-                Assert.Equal(New Object() {CShort(2), "CI", "POL9446", "Test Health Plan 9446", "Ann Payne", payer, s.PracticeId, True},
+                Assert.Equal(New Object() {CShort(2), "CI", "POL9546", "Test Health Plan 9546", "Ann Payne", payer, s.PracticeId, True},
                              New Object() {oPayer.COB, oPayer.ClaimType, oPayer.PolicyNumber, oPayer.PayerName, oPayer.InsuredName, oPayer.Id, oPayer.PracticeID, oPayer.BillWithPriorInd})
             Finally
                 s.Exec("DELETE FROM encounter_payer WHERE enc_id = @p0", encounter)

@@ -14,7 +14,7 @@ Public Class EligibilityIssue44Tests
     ' patient and asks the real-time server for its rules; the submission is recorded with the server's failure.
     <Fact>
     Public Sub BatchEligibilityOfAnEncounterIsSubmittedAndRecorded()
-        Using s As New EpmSession("9447")
+        Using s As New EpmSession("9547")
             Dim person = Guid.NewGuid().ToString().ToUpper()
             Dim encounter = Guid.NewGuid().ToString().ToUpper()
             Dim database = Guid.NewGuid().ToString().ToUpper()
@@ -22,12 +22,12 @@ Public Class EligibilityIssue44Tests
             Dim personPayer = Guid.NewGuid().ToString().ToUpper()
             Try
                 s.Exec("INSERT INTO rts_info (database_id, max_trans_per_batch) VALUES (@p0, 25)", database)
-                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9447001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
-                s.Exec("INSERT INTO patient (person_id, enterprise_id, practice_id, med_rec_nbr) VALUES (@p0, @p1, @p2, '9447')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9547001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO patient (person_id, enterprise_id, practice_id, med_rec_nbr) VALUES (@p0, @p1, @p2, '9547')", person, s.EnterpriseId, s.PracticeId)
                 s.Exec("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, enc_status, billable_ind, guar_id, guar_type, rendering_provider_id) VALUES (@p0, @p1, @p2, @p3, 1, now(), 'U', 'N', @p3, 'P', @p4)", encounter, s.EnterpriseId, s.PracticeId, person, Guid.NewGuid().ToString().ToUpper())
-                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Test Health Plan 9447', 'CI')", payer)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Test Health Plan 9547', 'CI')", payer)
                 s.Exec("INSERT INTO practice_payers (practice_id, payer_id, eligibility_ind) VALUES (@p0, @p1, 'Y')", s.PracticeId, payer)
-                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Test Health Plan 9447', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Test Health Plan 9547', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
                 Dim oEligRef As New MITAREXEligRef(s.Misc, s.ODBC, s.ODBC, s.PlayBook, s.EventSettings, s.Security, s.SigEvents, s.License)
                 oEligRef.EncounterID = encounter
                 Dim shown As New List(Of String)
@@ -55,14 +55,14 @@ Public Class EligibilityIssue44Tests
     ' submission is recorded as having found nothing to process.
     <Fact>
     Public Sub BatchWithoutAnEligibleInsuranceRecordsNothingToProcess()
-        Using s As New EpmSession("9448")
+        Using s As New EpmSession("9548")
             Dim person = Guid.NewGuid().ToString().ToUpper()
             Dim encounter = Guid.NewGuid().ToString().ToUpper()
             Dim database = Guid.NewGuid().ToString().ToUpper()
             Try
                 s.Exec("INSERT INTO rts_info (database_id, max_trans_per_batch) VALUES (@p0, 25)", database)
-                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9448001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
-                s.Exec("INSERT INTO patient (person_id, enterprise_id, practice_id, med_rec_nbr) VALUES (@p0, @p1, @p2, '9448')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9548001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO patient (person_id, enterprise_id, practice_id, med_rec_nbr) VALUES (@p0, @p1, @p2, '9548')", person, s.EnterpriseId, s.PracticeId)
                 s.Exec("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, enc_status, billable_ind, guar_id, guar_type, rendering_provider_id) VALUES (@p0, @p1, @p2, @p3, 1, now(), 'U', 'N', @p3, 'P', @p4)", encounter, s.EnterpriseId, s.PracticeId, person, Guid.NewGuid().ToString().ToUpper())
                 Dim oEligRef As New MITAREXEligRef(s.Misc, s.ODBC, s.ODBC, s.PlayBook, s.EventSettings, s.Security, s.SigEvents, s.License)
                 oEligRef.EncounterID = encounter
@@ -83,7 +83,7 @@ Public Class EligibilityIssue44Tests
     ' with that error before its dialog, and no submission is recorded.
     <Fact>
     Public Sub BatchWithoutTheServersSettingsStopsBeforeItsDialog()
-        Using s As New EpmSession("9449")
+        Using s As New EpmSession("9549")
             Dim oEligRef As New MITAREXEligRef(s.Misc, s.ODBC, s.ODBC, s.PlayBook, s.EventSettings, s.Security, s.SigEvents, s.License)
             oEligRef.EncounterID = Guid.NewGuid().ToString().ToUpper()
             Dim shown As New List(Of String)

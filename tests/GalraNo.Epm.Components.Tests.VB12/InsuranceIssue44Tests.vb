@@ -43,14 +43,14 @@ Public Class InsuranceIssue44Tests
     ' screen reports the save.
     <Fact>
     Public Sub ChangedPolicyIsSavedOnOk()
-        Using s As New EpmSession("9441")
+        Using s As New EpmSession("9541")
             Dim person = Guid.NewGuid().ToString().ToUpper()
             Dim payer = Guid.NewGuid().ToString().ToUpper()
             Dim personPayer = Guid.NewGuid().ToString().ToUpper()
             Try
-                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9441001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
-                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Zebra Mutual 9441', 'CI')", payer)
-                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Zebra Mutual 9441', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9541001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Zebra Mutual 9541', 'CI')", payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Zebra Mutual 9541', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
                 Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify, person, payer)
                 oIns.PersonPayerID = personPayer
                 ChangePolicy(oIns, "POL2", False)
@@ -69,14 +69,14 @@ Public Class InsuranceIssue44Tests
     ' the save stopped with a NullReferenceException while its procedure was missing).
     <Fact>
     Public Sub ChangedPolicyIsSavedWhenTheScreenIsClosed()
-        Using s As New EpmSession("9443")
+        Using s As New EpmSession("9543")
             Dim person = Guid.NewGuid().ToString().ToUpper()
             Dim payer = Guid.NewGuid().ToString().ToUpper()
             Dim personPayer = Guid.NewGuid().ToString().ToUpper()
             Try
-                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9443001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
-                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Zebra Mutual 9443', 'CI')", payer)
-                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Zebra Mutual 9443', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9543001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Zebra Mutual 9543', 'CI')", payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Zebra Mutual 9543', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
                 Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify, person, payer)
                 oIns.PersonPayerID = personPayer
                 ChangePolicy(oIns, "POL3", True)
@@ -94,12 +94,12 @@ Public Class InsuranceIssue44Tests
     ' Medigap id that Medicare insurance takes, and OK adds the patient's insurance with them.
     <Fact>
     Public Sub NewMedicareInsuranceIsAddedWithItsMedigapId()
-        Using s As New EpmSession("9442")
+        Using s As New EpmSession("9542")
             Dim person = Guid.NewGuid().ToString().ToUpper()
             Dim payer = Guid.NewGuid().ToString().ToUpper()
             Try
-                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9442001', @p1, @p2, 'Payne', 'Ann', '19500101', 'F')", person, s.EnterpriseId, s.PracticeId)
-                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type, ins_type) VALUES (@p0, 'Medicare 9442', 'MB', 'MB')", payer)
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9542001', @p1, @p2, 'Payne', 'Ann', '19500101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type, ins_type) VALUES (@p0, 'Medicare 9542', 'MB', 'MB')", payer)
                 Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceNew, person, payer)
                 Dim offered As Boolean() = Nothing
                 Dim done As Boolean = False
@@ -131,12 +131,12 @@ Public Class InsuranceIssue44Tests
     ' A payer of another claim type (commercial) is not offered the Medicare MSP reason nor the Medigap id.
     <Fact>
     Public Sub CommercialInsuranceIsNotOfferedTheMedicareFields()
-        Using s As New EpmSession("9444")
+        Using s As New EpmSession("9544")
             Dim person = Guid.NewGuid().ToString().ToUpper()
             Dim payer = Guid.NewGuid().ToString().ToUpper()
             Try
-                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9444001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
-                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type, ins_type) VALUES (@p0, 'Zebra Mutual 9444', 'CI', 'C1')", payer)
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9544001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type, ins_type) VALUES (@p0, 'Zebra Mutual 9544', 'CI', 'C1')", payer)
                 Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceNew, person, payer)
                 Dim offered As Boolean() = Nothing
                 EpmSession.Messages(Sub() oIns.Go(),

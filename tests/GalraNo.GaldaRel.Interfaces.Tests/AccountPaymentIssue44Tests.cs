@@ -12,8 +12,8 @@ namespace GalraNo.GaldaRel.Interfaces.Tests
     // loads the account's charges through the procedure ng_express_load_charges, which no file holds.
     public class AccountPaymentIssue44Tests : IDisposable
     {
-        private const string Enterprise = "99452", Practice = "9452";
-        private const int User = 99452;
+        private const string Enterprise = "99552", Practice = "9552";
+        private const int User = 99552;
         private readonly string person = Guid.NewGuid().ToString().ToUpper();
         private readonly string account = Guid.NewGuid().ToString().ToUpper();
 
@@ -52,20 +52,20 @@ namespace GalraNo.GaldaRel.Interfaces.Tests
         public AccountPaymentIssue44Tests()
         {
             Remove();
-            Exec("INSERT INTO enterprise (enterprise_id, enterprise_name, delete_ind) VALUES (?, 'Enterprise 99452', 'N')", Enterprise);
-            Exec("INSERT INTO practice (enterprise_id, practice_id, practice_name, delete_ind) VALUES (?, ?, 'Practice 9452', 'N')", Enterprise, Practice);
+            Exec("INSERT INTO enterprise (enterprise_id, enterprise_name, delete_ind) VALUES (?, 'Enterprise 99552', 'N')", Enterprise);
+            Exec("INSERT INTO practice (enterprise_id, practice_id, practice_name, delete_ind) VALUES (?, ?, 'Practice 9552', 'N')", Enterprise, Practice);
             Exec("INSERT INTO enterprise_prefs (enterprise_id) VALUES (?)", Enterprise);
-            Exec("INSERT INTO user_mstr (user_id, login_id, password, pin_id, privacy_level, delete_ind, last_name, first_name) VALUES (?, 'epm9452', '', '', 0, 'N', 'User', 'Test')", User);
+            Exec("INSERT INTO user_mstr (user_id, login_id, password, pin_id, privacy_level, delete_ind, last_name, first_name) VALUES (?, 'epm9552', '', '', 0, 'N', 'User', 'Test')", User);
             Exec("INSERT INTO security_groups (group_id, enterprise_id, practice_id, group_name) VALUES (?, ?, ?, 'EPM tests')", User, Enterprise, Practice);
             Exec("INSERT INTO user_group_xref (user_id, group_id) VALUES (?, ?)", User, User);
-            Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (?, '9452001', ?, ?, 'Payne', 'Ann', '19700101', 'F')", person, Enterprise, Practice);
-            Exec("INSERT INTO accounts (acct_id, acct_nbr, guar_id, guar_type, practice_id) VALUES (?, '9452', ?, 'P', ?)", account, person, Practice);
+            Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (?, '9552001', ?, ?, 'Payne', 'Ann', '19700101', 'F')", person, Enterprise, Practice);
+            Exec("INSERT INTO accounts (acct_id, acct_nbr, guar_id, guar_type, practice_id) VALUES (?, '9552', ?, 'P', ?)", account, person, Practice);
         }
 
         private void Remove()
         {
             Exec("DELETE FROM accounts WHERE practice_id = ?", Practice);
-            Exec("DELETE FROM person WHERE person_nbr = '9452001' AND practice_id = ?", Practice);
+            Exec("DELETE FROM person WHERE person_nbr = '9552001' AND practice_id = ?", Practice);
             Exec("DELETE FROM batches WHERE practice_id = ?", Practice);
             Exec("DELETE FROM batch_groups WHERE practice_id = ?", Practice);
             Exec("DELETE FROM user_group_xref WHERE user_id = ?", User);
