@@ -48,6 +48,25 @@ BEGIN
 END
 $$;
 
+-- A date and time compared with a string reads the string as a date and time, as SQL Server converts it
+-- (=, <>, <, <=, >, >=; BETWEEN is the last four).
+DO $$
+DECLARE
+    op text;
+    n text;
+BEGIN
+    FOREACH op IN ARRAY ARRAY['=', '<>', '<', '<=', '>', '>='] LOOP
+        n := CASE op WHEN '=' THEN 'eq' WHEN '<>' THEN 'ne' WHEN '<' THEN 'lt' WHEN '<=' THEN 'le' WHEN '>' THEN 'gt' ELSE 'ge' END;
+        EXECUTE format('CREATE OR REPLACE FUNCTION tsql_ts_text_%s(timestamp, text) RETURNS boolean LANGUAGE sql IMMUTABLE STRICT AS ''SELECT $1 %s $2::timestamp''', n, op);
+        EXECUTE format('CREATE OR REPLACE FUNCTION tsql_text_ts_%s(text, timestamp) RETURNS boolean LANGUAGE sql IMMUTABLE STRICT AS ''SELECT $1::timestamp %s $2''', n, op);
+        IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = op AND oprleft = 'timestamp'::regtype AND oprright = 'text'::regtype) THEN
+            EXECUTE format('CREATE OPERATOR %s (LEFTARG = timestamp, RIGHTARG = text, FUNCTION = tsql_ts_text_%s)', op, n);
+            EXECUTE format('CREATE OPERATOR %s (LEFTARG = text, RIGHTARG = timestamp, FUNCTION = tsql_text_ts_%s)', op, n);
+        END IF;
+    END LOOP;
+END
+$$;
+
 -- SQL Server's datetime holds time in 1/300 seconds.
 CREATE OR REPLACE FUNCTION tsql_datetime(t timestamp) RETURNS timestamp LANGUAGE sql IMMUTABLE STRICT AS $$
     SELECT date_trunc('second', t) + round(extract(microseconds FROM t)::numeric % 1000000 * 3 / 10000) * interval '1 millisecond' * 10 / 3

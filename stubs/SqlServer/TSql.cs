@@ -87,6 +87,7 @@ namespace SqlServer
             Functions(t);
             Top(t);
             NullColumns(t);
+            CaseColumns(t);
             return Join(t);
         }
 
@@ -359,6 +360,43 @@ namespace SqlServer
                             || (t[n].Kind == K.Word && !t[n].Is("IS")) || t[n].Kind == K.QIdent);
                     if (column)
                         t[i] = new Tok(K.Word, "CAST(NULL AS int)");
+                }
+            }
+        }
+
+        /// <summary>
+        /// A select list's CASE ... END without an alias has no name on SQL Server; PostgreSQL names it after its ELSE
+        /// column, which makes an ORDER BY of that column's name ambiguous. It is given PostgreSQL's name for an
+        /// unnamed column.
+        /// </summary>
+        private static void CaseColumns(List<Tok> t)
+        {
+            for (int i = 0; i < t.Count; i++)
+            {
+                if (!t[i].Is("SELECT"))
+                    continue;
+                int item = Next(t, i + 1), depth = 0;
+                for (int j = item; j >= 0 && j < t.Count; j++)
+                {
+                    if (t[j].Kind == K.LParen) depth++;
+                    else if (t[j].Kind == K.RParen && --depth < 0) break;
+                    if (depth != 0) continue;
+                    if (t[j].Kind == K.Semi || t[j].Is("FROM") || t[j].Is("INTO") || t[j].Is("SELECT") && j != i) break;
+                    if (t[j].Kind == K.Comma) { item = Next(t, j + 1); continue; }
+                    if (j != item || !t[j].Is("CASE")) continue;
+                    int end = j + 1;
+                    for (int cases = 1; end < t.Count; end++)
+                    {
+                        if (t[end].Is("CASE")) cases++;
+                        else if (t[end].Is("END") && --cases == 0) break;
+                    }
+                    int n = Next(t, end + 1);
+                    if (end < t.Count && (n < 0 || t[n].Kind == K.Comma || t[n].Kind == K.Semi || t[n].Kind == K.RParen
+                        || t[n].Is("FROM") || t[n].Is("INTO") || t[n].Is("UNION") || t[n].Is("ORDER")))
+                    {
+                        t.Insert(end + 1, new Tok(K.QIdent, " AS \"?column?\""));
+                    }
+                    j = end;
                 }
             }
         }
