@@ -276,7 +276,7 @@ namespace GalraNo.DataAccess
             X509Certificate2 xcert = new X509Certificate2();
             try
             {
-              xcert.Import(bytes, certPassw,
+              xcert = new X509Certificate2(bytes, certPassw,
                          X509KeyStorageFlags.Exportable | X509KeyStorageFlags.PersistKeySet);
               certPassw = string.Empty;
             }
