@@ -47,7 +47,7 @@ ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS unmatched_refill_provider_pre
 -- given (all for an empty id), with the requesting pharmacy of the network's directory and the prescriber it was sent
 -- to. No rule for the patient-sharing exclusion is in the files: every request is open to the user.
 CREATE OR REPLACE FUNCTION ng_ss_get_unmatched_requests(pi_user_id varchar, pi_enterprise_id varchar, pi_practice_id varchar,
-    pi_provider_id varchar, pi_enable_exclusion integer)
+    pi_provider_id varchar, pi_enable_exclusion integer DEFAULT 0)
 RETURNS TABLE (request_id varchar, rx_request_name varchar, request_med varchar, sig varchar, requested_amount varchar,
     last_fill_date varchar, days_supply varchar, written_date varchar, notes varchar, req_refill_qty varchar,
     requesting_ncpdp_id varchar, provider_id varchar, dea_class varchar, ndc_id varchar, matched_person_id varchar,
