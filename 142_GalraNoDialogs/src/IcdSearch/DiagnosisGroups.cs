@@ -1,13 +1,18 @@
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
+using GalraNo.Core;
+using GalraNo.Data;
 
 namespace GalraNo.Dialogs.IcdSearch
 {
     /// <summary>
     /// The tree beside the ICD search grid: all diagnoses, the patient's and chronic diagnoses,
     /// the legacy-code mapping, the favourite groups and the categories. Choosing a node raises the
-    /// event that tells the search form which mode to search in.
+    /// event that tells the search form which mode to search in. The favourite groups are the
+    /// user's of the practice (icd_favorite_mstr) and hold codes (icd_favorite_xref): a group is
+    /// made from the Favorites node's menu and named in the tree, and a code is added by the
+    /// grid's menu or by dropping its row on the group.
     /// </summary>
     public class DiagnosisGroups : UserControl
     {
@@ -33,11 +38,15 @@ namespace GalraNo.Dialogs.IcdSearch
         private const string LegacyMappingKey = "_legacy";
         private const string FavoritesKey = "_favorites";
         private const string CategoriesKey = "_categories";
+        private const string NewFavoriteKey = "_newfavorite";
 
         private readonly TreeView m_Tree;
         private readonly Dictionary<string, string> m_Favorites = new Dictionary<string, string>();
         private bool m_FavoriteExpanded = true;
         private bool m_CategoryExpanded = true;
+        private readonly ContextMenuStrip m_FavoritesMenu;
+        private string m_PracticeId;
+        private int m_UserId;
 
         public DiagnosisGroups()
         {
@@ -47,6 +56,14 @@ namespace GalraNo.Dialogs.IcdSearch
             m_Tree.AfterSelect += Tree_AfterSelect;
             m_Tree.AfterExpand += Tree_AfterExpandCollapse;
             m_Tree.AfterCollapse += Tree_AfterExpandCollapse;
+            m_Tree.LabelEdit = true;
+            m_Tree.BeforeLabelEdit += Tree_BeforeLabelEdit;
+            m_Tree.AfterLabelEdit += Tree_AfterLabelEdit;
+            m_Tree.AllowDrop = true;
+            m_Tree.DragOver += Tree_DragOver;
+            m_Tree.DragDrop += Tree_DragDrop;
+            m_FavoritesMenu = new ContextMenuStrip();
+            m_FavoritesMenu.Items.Add("New Favorite Group", null, NewFavoriteGroup_Click);
             this.Controls.Add(m_Tree);
         }
 
@@ -70,6 +87,10 @@ namespace GalraNo.Dialogs.IcdSearch
         public void LoadTree(Guid providerId, string practiceId, int userId, string categoryId, bool showEpmCategories,
             bool icdMapping, string personId)
         {
+            m_PracticeId = practiceId;
+            m_UserId = userId;
+            LoadFavorites();
+
             m_Tree.BeginUpdate();
             m_Tree.Nodes.Clear();
             m_Tree.Nodes.Add(AllDiagnosesKey, "All Diagnoses");
@@ -80,6 +101,7 @@ namespace GalraNo.Dialogs.IcdSearch
             }
             m_Tree.Nodes.Add(LegacyMappingKey, "ICD-9 Mapping");
             TreeNode favorites = m_Tree.Nodes.Add(FavoritesKey, "Favorites");
+            favorites.ContextMenuStrip = m_FavoritesMenu;
             foreach (KeyValuePair<string, string> favorite in m_Favorites)
                 favorites.Nodes.Add(favorite.Key, favorite.Value).Tag = favorite.Key;
             m_Tree.Nodes.Add(CategoriesKey, "Categories");
@@ -101,16 +123,108 @@ namespace GalraNo.Dialogs.IcdSearch
             return new Dictionary<string, string>(m_Favorites);
         }
 
+        /// <summary>Adds the row's code to the group (once).</summary>
         public void AddToFavoriteGroup(string favoriteId, DataGridViewRow row)
         {
+            using (DatabaseClient db = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                SmartParam[] key = { new SmartParam("@favorite_id", new Guid(favoriteId)), new SmartParam("@icd_code", IcdCode(row)) };
+                if (db.ExecuteSmartValue("SELECT COUNT(*) FROM icd_favorite_xref WHERE favorite_id = @favorite_id AND icd_code = @icd_code", key).GetInt32() == 0)
+                    db.ExecuteNonQuery("INSERT INTO icd_favorite_xref (favorite_id, icd_code) VALUES (@favorite_id, @icd_code)", key);
+            }
             if (OnFavoriteDropped != null)
                 OnFavoriteDropped(this, EventArgs.Empty);
         }
 
         public void DeleteFromFavoriteGroup(string favoriteId, DataGridViewRow row)
         {
+            using (DatabaseClient db = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                db.ExecuteNonQuery("DELETE FROM icd_favorite_xref WHERE favorite_id = @favorite_id AND icd_code = @icd_code",
+                    new SmartParam("@favorite_id", new Guid(favoriteId)), new SmartParam("@icd_code", IcdCode(row)));
+            }
             if (OnFavoriteDropped != null)
                 OnFavoriteDropped(this, EventArgs.Empty);
+        }
+
+        /// <summary>The code of a search grid's row (its ICDCode column, bound or copied).</summary>
+        private static string IcdCode(DataGridViewRow row)
+        {
+            return Convert.ToString(row.Cells["ICDCode"].Value);
+        }
+
+        /// <summary>The user's favourite groups of the practice, by name.</summary>
+        private void LoadFavorites()
+        {
+            m_Favorites.Clear();
+            using (DatabaseClient db = new DatabaseClient(InstanceMgr.ProcessInstance))
+            using (SmartDataTable groups = new SmartDataTable("SELECT favorite_id, favorite_name FROM icd_favorite_mstr WHERE practice_id = @practice_id "
+                + "AND user_id = @user_id ORDER BY favorite_name", db, true, new SmartParam("@practice_id", m_PracticeId), new SmartParam("@user_id", m_UserId)))
+            {
+                foreach (SmartRow group in groups)
+                    m_Favorites[group["favorite_id"].GetString()] = group["favorite_name"].GetString();
+            }
+        }
+
+        private void NewFavoriteGroup_Click(object sender, EventArgs e)
+        {
+            TreeNode favorites = m_Tree.Nodes[FavoritesKey];
+            TreeNode group = favorites.Nodes.Add(NewFavoriteKey, "New Group");
+            favorites.Expand();
+            group.BeginEdit();
+        }
+
+        /// <summary>Only a new group is named in the tree.</summary>
+        private void Tree_BeforeLabelEdit(object sender, NodeLabelEditEventArgs e)
+        {
+            e.CancelEdit = e.Node.Name != NewFavoriteKey;
+        }
+
+        /// <summary>The new group is stored under the name given; without a name it is dropped.</summary>
+        private void Tree_AfterLabelEdit(object sender, NodeLabelEditEventArgs e)
+        {
+            if (e.Node.Name != NewFavoriteKey)
+                return;
+            string name = e.Label == null ? e.Node.Text : e.Label.Trim();
+            if (name.Length == 0)
+            {
+                e.CancelEdit = true;
+                e.Node.Remove();
+                return;
+            }
+            Guid favoriteId = Guid.NewGuid();
+            using (DatabaseClient db = new DatabaseClient(InstanceMgr.ProcessInstance))
+            {
+                db.ExecuteNonQuery("INSERT INTO icd_favorite_mstr (favorite_id, practice_id, user_id, favorite_name, created_by, create_timestamp) "
+                    + "VALUES (@favorite_id, @practice_id, @user_id, @favorite_name, @created_by, @create_timestamp)",
+                    new SmartParam("@favorite_id", favoriteId), new SmartParam("@practice_id", m_PracticeId), new SmartParam("@user_id", m_UserId),
+                    new SmartParam("@favorite_name", name), new SmartParam("@created_by", m_UserId), new SmartParam("@create_timestamp", DateTime.Now));
+            }
+            e.Node.Name = favoriteId.ToString();
+            e.Node.Tag = favoriteId.ToString();
+            m_Favorites[favoriteId.ToString()] = name;
+            if (OnNewFavoriteGroup != null)
+                OnNewFavoriteGroup(this, EventArgs.Empty);
+        }
+
+        /// <summary>The favourite group under the point (client coordinates of the tree), or null.</summary>
+        private TreeNode FavoriteAt(int x, int y)
+        {
+            TreeNode node = m_Tree.GetNodeAt(m_Tree.PointToClient(new System.Drawing.Point(x, y)));
+            return node != null && node.Parent != null && node.Parent.Name == FavoritesKey && node.Name != NewFavoriteKey ? node : null;
+        }
+
+        private void Tree_DragOver(object sender, DragEventArgs e)
+        {
+            e.Effect = e.Data.GetDataPresent(typeof(DataGridViewRow)) && FavoriteAt(e.X, e.Y) != null ? DragDropEffects.Move : DragDropEffects.None;
+        }
+
+        private void Tree_DragDrop(object sender, DragEventArgs e)
+        {
+            TreeNode group = FavoriteAt(e.X, e.Y);
+            DataGridViewRow row = e.Data.GetData(typeof(DataGridViewRow)) as DataGridViewRow;
+            if (group != null && row != null)
+                AddToFavoriteGroup((string)group.Tag, row);
         }
 
         private void ApplyExpanded(string key, bool expanded)
