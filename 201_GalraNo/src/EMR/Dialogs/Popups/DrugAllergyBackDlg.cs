@@ -96,6 +96,7 @@ namespace GalraNo.EMR.Dialogs.Popups
             DrugAllergyDlg newAllergy = new DrugAllergyDlg(ref da);
             if (newAllergy.ShowDialog() == DialogResult.OK)
             {
+                da.m_Allergy = newAllergy.m_Allergy;
                 b = true;
             }
             // Closes this host even though it may never have been shown.

@@ -64,8 +64,8 @@ namespace GalraNo.EMR.Dialogs.Popups
             allergy.AllergyTypeID = data.ConceptIdType;
 
             ListViewItem lvItem = new ListViewItem(data.ConceptIdDescription);
-            lvItem.Tag = data;
-            lvItem.ImageIndex = GetImageIndex(data.ConceptId);
+            lvItem.Tag = allergy;
+            lvItem.ImageIndex = GetImageIndex(data.ConceptIdType);
 
             ngListView1.Items.Add(lvItem);
         }
@@ -133,6 +133,11 @@ namespace GalraNo.EMR.Dialogs.Popups
                     _dbHelper.checkStartsWith = radioStartsWith.Checked || radioContains.Checked;
                     _dbHelper.checkEndsWith = radioEndsWith.Checked || radioContains.Checked;
 
+                    foreach (DrugAllergyPickListData data in _dbHelper.GetAllergens(textBox1.Text))
+                    {
+                        dacDAM4oh_FillSmartRow(data);
+                        rowCount++;
+                    }
 
                     ngListView1.EndUpdate();
 
