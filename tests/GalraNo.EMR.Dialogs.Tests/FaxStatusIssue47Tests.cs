@@ -56,9 +56,14 @@ namespace GalraNo.EMR.Dialogs.Tests
 
             fax.ShowFaxStatusDialog(enumFaxType.Document);
 
+            int stamped = Database.Count("SELECT COUNT(*) FROM fax_result WHERE fax_result_id = @id AND create_timestamp IS NOT NULL AND modify_timestamp IS NOT NULL",
+                new SmartParam("@id", fax.UniqueFaxID));
+            using (var db = Database.Open())
+                db.ExecuteNonQuery("DELETE FROM fax_result WHERE fax_result_id = @id", new SmartParam("@id", fax.UniqueFaxID));
+            foreach (string queued in Directory.GetFiles(Database.FaxQueue, fax.UniqueFaxID + "*"))
+                File.Delete(queued);
             Assert.NotNull(listed);
-            Assert.Equal(1, Database.Count("SELECT COUNT(*) FROM fax_result WHERE fax_result_id = @id AND create_timestamp IS NOT NULL AND modify_timestamp IS NOT NULL",
-                new SmartParam("@id", fax.UniqueFaxID)));
+            Assert.Equal(1, stamped);
         }
     }
 }
