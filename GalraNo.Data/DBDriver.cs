@@ -29,12 +29,12 @@ namespace GalraNo.Data
         /// <summary>The client's open connection.</summary>
         public IDbConnection GetConnection()
         {
-            return m_Client.DBConnection;
+            return m_Client.ProviderConnection;
         }
 
         public DBCommand CreateCommand()
         {
-            DbCommand cmd = m_Client.DBConnection.CreateCommand();
+            DbCommand cmd = m_Client.ProviderConnection.CreateCommand();
             cmd.CommandTimeout = m_Client.SmartCommandTimeout;
             return new DBCommand(DBDriverType, cmd);
         }

@@ -22,6 +22,7 @@ namespace GalraNo.Data
         private readonly InstanceMgr m_Instance;
         private readonly Settings m_Settings;
         private DbConnection m_Connection;
+        private DbConnection m_Translating;
         private DbTransaction m_Transaction;
         private DBDriver m_Driver;
         private TimeZoneDbHelper.Instance m_TimeZoneDbHelper;
@@ -181,7 +182,22 @@ namespace GalraNo.Data
             get { return m_Connection != null && m_Connection.State == ConnectionState.Open; }
         }
 
+        /// <summary>
+        /// The open connection; on a PostgreSQL DSN, one whose commands run their T-SQL through the translation (LINQ to
+        /// SQL's DataContext and the other callers that make their own commands on it).
+        /// </summary>
         public DbConnection DBConnection
+        {
+            get
+            {
+                if (m_Translating == null && m_Connection != null && DBType == DatabaseType.PostgreSQL)
+                    m_Translating = new TSqlConnection(m_Connection);
+                return m_Translating ?? m_Connection;
+            }
+        }
+
+        /// <summary>The provider's own open connection (DBDriver's commands and data adapters are the provider's).</summary>
+        internal DbConnection ProviderConnection
         {
             get { return m_Connection; }
         }
@@ -431,6 +447,7 @@ namespace GalraNo.Data
             {
                 m_Connection.Dispose();
                 m_Connection = null;
+                m_Translating = null;
             }
         }
     }

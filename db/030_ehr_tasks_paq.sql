@@ -45,7 +45,7 @@ CREATE TABLE IF NOT EXISTS provider_practice_mstr (
     PRIMARY KEY (provider_id, practice_id)
 );
 CREATE TABLE IF NOT EXISTS user_provider_relationship (
-    relationship_id   integer PRIMARY KEY,
+    relationship_id   uuid PRIMARY KEY,
     relationship_desc varchar(30)
 );
 CREATE TABLE IF NOT EXISTS user_provider_xref (
@@ -53,7 +53,7 @@ CREATE TABLE IF NOT EXISTS user_provider_xref (
     practice_id     varchar(4) NOT NULL,
     user_id         integer NOT NULL,
     provider_id     uuid NOT NULL,
-    relationship_id integer,
+    relationship_id uuid,
     effective_date  timestamp,
     end_date        timestamp,
     PRIMARY KEY (practice_id, user_id, provider_id)

@@ -122,5 +122,9 @@ CREATE TABLE IF NOT EXISTS patient_alerts_ehr_history (
     PRIMARY KEY (alert_id, seq_num)
 );
 
+-- A new installation's user-provider relationship 'Self' (a user who is the provider), which the EHR's provider
+-- look-ups join by that name.
+INSERT INTO user_provider_relationship (relationship_id, relationship_desc) VALUES ('00000000-0000-0000-0000-000000000001', 'Self') ON CONFLICT DO NOTHING;
+
 -- A new installation has single sign-on off (the system-wide preference 1754 that the sign-on reads).
 INSERT INTO preference_list (user_id, preference_id, preference_value) VALUES (-1, 1754, 'N') ON CONFLICT DO NOTHING;

@@ -70,9 +70,7 @@ namespace GalraNo.EMR.BusinessLogic.Tests
                     db.ExecuteNonQuery("DELETE FROM location_mstr WHERE location_id = @id", new SmartParam("@id", LocationId));
                     db.ExecuteNonQuery("INSERT INTO location_mstr (location_id, location_name, place_of_service, delete_ind) VALUES (@id, 'Queue Clinic', '11', 'N')",
                         new SmartParam("@id", LocationId));
-                    db.ExecuteNonQuery("DELETE FROM user_provider_relationship WHERE relationship_id = 24");
-                    db.ExecuteNonQuery("INSERT INTO user_provider_relationship (relationship_id, relationship_desc) VALUES (24, 'Self')");
-                    db.ExecuteNonQuery("INSERT INTO user_provider_xref (enterprise_id, practice_id, user_id, provider_id, relationship_id) VALUES (@e, @p, @u, @prov, 24)",
+                    db.ExecuteNonQuery("INSERT INTO user_provider_xref (enterprise_id, practice_id, user_id, provider_id, relationship_id) VALUES (@e, @p, @u, @prov, (SELECT relationship_id FROM user_provider_relationship WHERE relationship_desc = 'Self'))",
                         new SmartParam("@e", Enterprise), new SmartParam("@p", Practice), new SmartParam("@u", User), new SmartParam("@prov", ProviderId));
                     db.ExecuteNonQuery("INSERT INTO person (person_id, enterprise_id, practice_id, person_nbr, last_name, first_name, middle_name) VALUES (@id, @e, @p, 24, 'Patient', 'Pat', 'Q')",
                         new SmartParam("@id", PersonId.ToString()), new SmartParam("@e", Enterprise), new SmartParam("@p", Practice));

@@ -78,7 +78,7 @@ namespace GalraNo.EMR.BusinessLogic2.Tests
                     db.ExecuteNonQuery("DELETE FROM drug_mstr WHERE medid = @m", new SmartParam("@m", MedId));
                     db.ExecuteNonQuery("DELETE FROM fdb_ndc_medid_xref WHERE medid = @m", new SmartParam("@m", MedId));
                     db.ExecuteNonQuery("DELETE FROM fdb_med_name_search_mstr WHERE medid = @m", new SmartParam("@m", MedId));
-                    db.ExecuteNonQuery("DELETE FROM user_provider_relationship WHERE relationship_id IN (195, 196)");
+                    db.ExecuteNonQuery("DELETE FROM user_provider_relationship WHERE relationship_id = '00000000-0000-0000-0000-000000000196'");
 
                     db.ExecuteNonQuery("INSERT INTO practice (enterprise_id, practice_id, practice_name, delete_ind, address_line_1, city, state, zip) "
                         + "VALUES (@e, @p, 'Rx Practice', 'N', '1 Main St', 'Springfield', 'IL', '62701')", e, p);
@@ -93,9 +93,9 @@ namespace GalraNo.EMR.BusinessLogic2.Tests
                         new SmartParam("@id", OtherProviderId));
                     db.ExecuteNonQuery("INSERT INTO provider_practice_mstr (provider_id, practice_id, delete_ind) VALUES (@a, @p, 'N'), (@b, @p, 'N')",
                         new SmartParam("@a", ProviderId), new SmartParam("@b", OtherProviderId), p);
-                    db.ExecuteNonQuery("INSERT INTO user_provider_relationship (relationship_id, relationship_desc) VALUES (195, 'Self'), (196, 'Staff')");
+                    db.ExecuteNonQuery("INSERT INTO user_provider_relationship (relationship_id, relationship_desc) VALUES ('00000000-0000-0000-0000-000000000196', 'Staff')");
                     db.ExecuteNonQuery("INSERT INTO user_provider_xref (enterprise_id, practice_id, user_id, provider_id, relationship_id) VALUES "
-                        + "(@e, @p, 1951, @a, 195), (@e, @p, 1953, @b, 195), (@e, @p, 1951, @b, 196)", e, p,
+                        + "(@e, @p, 1951, @a, (SELECT relationship_id FROM user_provider_relationship WHERE relationship_desc = 'Self')), (@e, @p, 1953, @b, (SELECT relationship_id FROM user_provider_relationship WHERE relationship_desc = 'Self')), (@e, @p, 1951, @b, '00000000-0000-0000-0000-000000000196')", e, p,
                         new SmartParam("@a", ProviderId), new SmartParam("@b", OtherProviderId));
                     db.ExecuteNonQuery("INSERT INTO person (person_id, enterprise_id, practice_id, person_nbr, last_name, first_name, sex, date_of_birth, address_line_1, city, state, zip, home_phone) "
                         + "VALUES (@id, @e, @p, '1950', 'Patient', 'Pat', 'F', '19700101', '2 Oak St', 'Springfield', 'IL', '62702', '5550002000')",

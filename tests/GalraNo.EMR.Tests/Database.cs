@@ -55,9 +55,7 @@ namespace GalraNo.EMR.Tests
                         new SmartParam("@last", "Queue"), new SmartParam("@first", "Quinn"));
                     db.ExecuteNonQuery("INSERT INTO provider_mstr (provider_id, first_name, last_name, degree, description, delete_ind) VALUES (@id, 'Quinn', 'Queue', 'MD', 'Queue MD, Quinn', 'N')",
                         new SmartParam("@id", ProviderId));
-                    db.ExecuteNonQuery("DELETE FROM user_provider_relationship WHERE relationship_id = 21");
-                    db.ExecuteNonQuery("INSERT INTO user_provider_relationship (relationship_id, relationship_desc) VALUES (21, 'Self')");
-                    db.ExecuteNonQuery("INSERT INTO user_provider_xref (enterprise_id, practice_id, user_id, provider_id, relationship_id) VALUES (@e, @p, @u, @prov, 21)",
+                    db.ExecuteNonQuery("INSERT INTO user_provider_xref (enterprise_id, practice_id, user_id, provider_id, relationship_id) VALUES (@e, @p, @u, @prov, (SELECT relationship_id FROM user_provider_relationship WHERE relationship_desc = 'Self'))",
                         new SmartParam("@e", Enterprise), new SmartParam("@p", Practice), new SmartParam("@u", Recipient), new SmartParam("@prov", ProviderId));
                     db.ExecuteNonQuery("DELETE FROM location_mstr WHERE location_id = @id", new SmartParam("@id", new Guid("21000000-0000-0000-0000-000000000003")));
                     db.ExecuteNonQuery("INSERT INTO location_mstr (location_id, location_name, delete_ind) VALUES (@id, 'Main Office', 'N')",

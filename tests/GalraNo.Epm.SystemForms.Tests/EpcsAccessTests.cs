@@ -106,9 +106,8 @@ namespace GalraNo.Epm.SystemForms.Tests
         [Fact]
         public void APrescriberWithTheDeaNumberOfTheirOwnProviderPassesTheDeaCheck()
         {
-            Database.Run("INSERT INTO user_provider_relationship (relationship_id, relationship_desc) SELECT 971, 'Self' WHERE NOT EXISTS (SELECT 1 FROM user_provider_relationship WHERE relationship_id = 971)");
             Database.Run("INSERT INTO provider_practice_mstr (provider_id, practice_id, dea_nbr) VALUES (@p, '0971', '')", new SmartParam("@p", Provider));
-            Database.Run("INSERT INTO user_provider_xref (enterprise_id, practice_id, user_id, provider_id, relationship_id) VALUES ('T0971', '0971', @u, @p, 971)",
+            Database.Run("INSERT INTO user_provider_xref (enterprise_id, practice_id, user_id, provider_id, relationship_id) VALUES ('T0971', '0971', @u, @p, (SELECT relationship_id FROM user_provider_relationship WHERE relationship_desc = 'Self'))",
                 new SmartParam("@u", User), new SmartParam("@p", Provider));
 
             Assert.Equal(ePCSResultCodesEnum.FAILURE_USER_HAS_NO_DEA_NUMBER, ePCSAccess.HasDeaNumber(User, "0971").ResultCode);
