@@ -276,8 +276,14 @@ Public Class ZENREROSysInfo
 	
 	Public Function GetIPAddress() As String
 		
-		
+		' the first IP version 4 address of this machine's host name
 		GetIPAddress = vbNullString
+		For Each oAddress As System.Net.IPAddress In System.Net.Dns.GetHostAddresses(System.Net.Dns.GetHostName())
+			If oAddress.AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork Then
+				GetIPAddress = oAddress.ToString
+				Exit For
+			End If
+		Next
 		
 	End Function
 	
