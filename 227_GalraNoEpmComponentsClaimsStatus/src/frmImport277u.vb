@@ -319,11 +319,10 @@ Partial Public Class frmImport277u
             sSE = Mid(aST(X), InStrRev(aST(X), "SE" & sElemDelim))
             aST(X) = Replace(aST(X), sSTHL, Nothing)
             aST(X) = Replace(aST(X), sSE, Nothing)
-            ' After the lead-in is cut, the first piece still begins with "HL" and the separator,
-            ' while every later piece has lost them. For the later pieces aSE(0) is HL01, aSE(2)
-            ' the level code HL03 and aSE(3) the child code HL04. The first piece is shifted by
-            ' one, so its aSE(2) is HL02, which is empty for a top level, and it matches no case.
-            aHL = Split(aST(X), sSy & "HL" & sElemDelim)
+            ' After the lead-in is cut, the piece begins with "HL" and the separator, which the
+            ' split takes from every later piece: they are cut from the first piece too, so in
+            ' every piece aSE(0) is HL01, aSE(2) the level code HL03 and aSE(3) the child code HL04.
+            aHL = Split(Mid(aST(X), Len("HL" & sElemDelim) + 1), sSy & "HL" & sElemDelim)
             For Y = 0 To UBound(aHL)
 
                 ' This is reset for every HL piece, so only a level-19 conversion sees True inside
@@ -342,17 +341,24 @@ Partial Public Class frmImport277u
                 aSE = Split(Mid(aHL(Y), 1, InStr(aHL(Y), sSy) - 1), sElemDelim)
                 Select Case aSE(2)
 
+                    ' The information source (payer) and receiver levels name the parties of the
+                    ' transaction: their HL and NM1 segments join the lead-in, which every level
+                    ' converted below them carries.
+                    Case "20", "21"
+                        sHL = "HL" & sElemDelim & aHL(Y) & sSy
+                        sSTHL = sSTHL & Mid(sHL, 1, InStr(InStr(sHL, sSy) + 1, sHL, sSy))
+
                     ' A level-19 piece is converted on its own, with its segments up to the next
-                    ' HL. The rebuilt text is ISA/GS, ST/BHT, "HL*3*2*19*1~NM1...~", the original
-                    ' SE, then GE/IEA.
+                    ' HL. The rebuilt text is ISA/GS, ST/BHT with the payer and receiver levels,
+                    ' "HL*3*2*19*1~NM1...~", the original SE, then GE/IEA. Its HL and NM1 (the
+                    ' provider) are kept for the levels below it.
                     Case "19"
                         sHL = "HL" & sElemDelim & aHL(Y) & sSy
+                        sBPHLSuffix = Mid(sHL, 1, InStr(InStr(sHL, sSy) + 1, sHL, sSy))
                         iSTSEPosition = Val(aSE(0))
                         mbBillingProviderLevel = True
 
                         sFile1 = sST277Header & sSTHL & sHL & sSE & sST277Trailer
-                        ' sHL is cleared right after use, so the 23/PT branch below adds nothing
-                        ' from this level.
                         sHL = Nothing
 
                         xmlDoc = oConvert.ConvertClaimStatusFile(sFile1)
@@ -368,7 +374,7 @@ Partial Public Class frmImport277u
                     Case "22"
                         sSTHLSuffix = "HL" & sElemDelim & aHL(Y) & sSy
                         If Val(aSE(3)) = 0 Then
-                            sFile1 = sST277Header & sSTHL & sSTHLSuffix & sSE & sST277Trailer
+                            sFile1 = sST277Header & sSTHL & sBPHLSuffix & sSTHLSuffix & sSE & sST277Trailer
                             sSTHLSuffix = Nothing
 
                             xmlDoc = oConvert.ConvertClaimStatusFile(sFile1)
@@ -377,11 +383,12 @@ Partial Public Class frmImport277u
                             MMInsertClaimStatusData(xmlDoc)
                         End If
 
-                    ' Dependent or patient level. The held subscriber HL goes in front of this one
-                    ' so the converter sees both, and is then cleared. A subscriber whose HL04 is
-                    ' not 0 is written only through the levels below it.
+                    ' Dependent or patient level. The held provider and subscriber HLs go in front
+                    ' of this one so the converter sees them all, and the subscriber is then
+                    ' cleared. A subscriber whose HL04 is not 0 is written only through the levels
+                    ' below it.
                     Case "23", "PT"
-                        sFile1 = sST277Header & sSTHL & sHL & sSTHLSuffix & "HL" & sElemDelim & aHL(Y) & sSy & sSE & sST277Trailer
+                        sFile1 = sST277Header & sSTHL & sBPHLSuffix & sSTHLSuffix & "HL" & sElemDelim & aHL(Y) & sSy & sSE & sST277Trailer
                         sSTHLSuffix = Nothing
 
                         xmlDoc = oConvert.ConvertClaimStatusFile(sFile1)
