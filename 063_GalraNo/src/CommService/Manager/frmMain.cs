@@ -3,6 +3,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using GalraNo.Core.ExceptionHandling;
 using GalraNo.GaldaRel.ClientObjects;
+using GalraNo.GaldaRel.Remoting;
 using GalraNo.GaldaRel.UI;
 using GalraNo.NextMD.UI;
 
@@ -90,6 +91,10 @@ namespace GalraNo.CommService.Manager
         public static void Main()
         {
             Application.EnableVisualStyles();
+            // As the console's main form does when it starts: the connection profile of this machine (the relay's
+            // object name and port in the application settings), then the services' list and the relay connection.
+            Globals.RemotingSettings = new RemotingProfile("Default");
+            Globals.InitializeRemoting();
             Application.Run(new frmMain());
         }
     }
