@@ -116,6 +116,10 @@ namespace GalraNo.Hie.Gateway.Service
                     System.Diagnostics.EventLogEntryType.Information);
 
                 ServiceHostBase currentServiceHost = this.serviceHostFactory.CreateServiceHost(classFullName, baseAddresses);
+                foreach (ServiceEndpoint endpoint in currentServiceHost.Description.Endpoints)
+                {
+                    endpoint.Behaviors.Add(new RunParameterInspectors());
+                }
 
                 System.Diagnostics.EventLog.WriteEntry(
                     this.ServiceName,

@@ -18,8 +18,7 @@ namespace GalraNo.Hie.Gateway2.Tests
         [Fact]
         public void AnAuditSentToTheGatewayIsReceivedOnTheAuditRepositorysUdpPort()
         {
-            Uri address;
-            ServiceHostBase host = Gateway.Open<IAtnaAuditClientService>(typeof(AtnaAuditClientService), out address);
+            Uri address = Gateway.Address("AuditClientService");
             var repository = new UdpClient(new IPEndPoint(IPAddress.Loopback, Gateway.AuditPort));
             var factory = new ChannelFactory<IAtnaAuditClientService>(new BasicHttpBinding(), new EndpointAddress(address));
             try
@@ -42,13 +41,12 @@ namespace GalraNo.Hie.Gateway2.Tests
             {
                 factory.Abort();
                 repository.Close();
-                host.Close();
             }
         }
     }
 
     [CollectionDefinition("Gateway")]
-    public class GatewayCollection
+    public class GatewayCollection : ICollectionFixture<GatewayService>
     {
     }
 }

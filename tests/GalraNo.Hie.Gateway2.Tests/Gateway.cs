@@ -1,23 +1,20 @@
 using System;
-using System.Collections.ObjectModel;
 using System.Globalization;
 using System.IO;
-using System.Linq;
 using System.Net;
 using System.Net.Sockets;
-using System.ServiceModel;
-using System.ServiceModel.Channels;
-using System.ServiceModel.Description;
-using System.ServiceModel.Dispatcher;
+using System.Reflection;
+using System.ServiceProcess;
 using GalraNo.Core.Cryptography;
-using GalraNo.Hie.Gateway;
+using GalraNo.Hie.Gateway.Service;
 using GalraNo.Hie.Gateway.Contracts;
 
 namespace GalraNo.Hie.Gateway2.Tests
 {
     /// <summary>
-    /// The gateway as 209 starts it: its service host factory (the container from the HIE settings file) opening a
-    /// service on 127.0.0.1. The settings name this machine for every outside system, each on a free port.
+    /// The gateway as its service host (209) serves it: the Windows service's start opens the gateway's services at the
+    /// addresses of the configuration (App.config: 127.0.0.1:18731), through its service host factory (the container
+    /// from the HIE settings file). The settings name this machine for every outside system, each on a free port.
     /// </summary>
     internal static class Gateway
     {
@@ -25,21 +22,25 @@ namespace GalraNo.Hie.Gateway2.Tests
         public static readonly int PixPort = FreeTcpPort();
         public static readonly int RegistryPort = FreeTcpPort();
 
-        private static readonly Lazy<HieGatewayServiceHostFactory> Factory = new Lazy<HieGatewayServiceHostFactory>(() =>
+        /// <summary>The address of a gateway service (the last part of its endpoint address).</summary>
+        public static Uri Address(string name)
+        {
+            return new Uri("http://127.0.0.1:18731/HieGateway/" + name);
+        }
+
+        /// <summary>Writes the HIE settings file, then starts the service as the service manager starts it.</summary>
+        public static ServiceBase Start()
         {
             File.WriteAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "HieGateway2.config"), Settings());
-            return new HieGatewayServiceHostFactory();
-        });
+            var service = new HieGatewayWindowsService();
+            typeof(ServiceBase).GetMethod("OnStart", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(service, new object[] { new string[0] });
+            return service;
+        }
 
-        /// <summary>Opens the service on 127.0.0.1 and returns its address.</summary>
-        public static ServiceHostBase Open<TContract>(Type service, out Uri address)
+        /// <summary>Stops the service as the service manager stops it.</summary>
+        public static void Stop(ServiceBase service)
         {
-            address = new Uri("http://127.0.0.1:" + FreeTcpPort() + "/HieGateway/" + service.Name);
-            ServiceHostBase host = Factory.Value.CreateServiceHost(service.FullName, new[] { address });
-            ServiceEndpoint endpoint = ((ServiceHost) host).AddServiceEndpoint(typeof(TContract), new BasicHttpBinding(), "");
-            endpoint.Behaviors.Add(new RunParameterInspectors());
-            host.Open();
-            return host;
+            typeof(ServiceBase).GetMethod("OnStop", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(service, null);
         }
 
         /// <summary>The user context of a suite application calling the gateway for external system 1 ("Local").</summary>
@@ -123,69 +124,16 @@ namespace GalraNo.Hie.Gateway2.Tests
                 return ((IPEndPoint) udp.Client.LocalEndPoint).Port;
             }
         }
+    }
 
-        /// <summary>
-        /// Mono's WCF dispatcher runs no parameter inspectors; this runs the ones the gateway's operation behaviors
-        /// (HieGatewayRequestValidation) installed, before and after the operation, as the dispatcher does.
-        /// </summary>
-        private class RunParameterInspectors : IEndpointBehavior
+    /// <summary>The gateway's service, started for the tests of the collection and stopped after them.</summary>
+    public sealed class GatewayService : IDisposable
+    {
+        private readonly ServiceBase service = Gateway.Start();
+
+        public void Dispose()
         {
-            public void AddBindingParameters(ServiceEndpoint endpoint, BindingParameterCollection bindingParameters)
-            {
-            }
-
-            public void ApplyClientBehavior(ServiceEndpoint endpoint, ClientRuntime clientRuntime)
-            {
-            }
-
-            public void ApplyDispatchBehavior(ServiceEndpoint endpoint, EndpointDispatcher endpointDispatcher)
-            {
-                foreach (DispatchOperation operation in endpointDispatcher.DispatchRuntime.Operations)
-                {
-                    operation.Invoker = new Invoker(operation, operation.Invoker);
-                }
-            }
-
-            public void Validate(ServiceEndpoint endpoint)
-            {
-            }
-        }
-
-        private class Invoker : IOperationInvoker
-        {
-            private readonly DispatchOperation operation;
-            private readonly IOperationInvoker inner;
-
-            public Invoker(DispatchOperation operation, IOperationInvoker inner)
-            {
-                this.operation = operation;
-                this.inner = inner;
-            }
-
-            public bool IsSynchronous { get { return inner.IsSynchronous; } }
-
-            public object[] AllocateInputs() { return inner.AllocateInputs(); }
-
-            public object Invoke(object instance, object[] inputs, out object[] outputs)
-            {
-                var states = operation.ParameterInspectors.Select(i => i.BeforeCall(operation.Name, inputs)).ToList();
-                object result = inner.Invoke(instance, inputs, out outputs);
-                for (int i = 0; i < states.Count; i++)
-                {
-                    operation.ParameterInspectors[i].AfterCall(operation.Name, outputs, result, states[i]);
-                }
-                return result;
-            }
-
-            public IAsyncResult InvokeBegin(object instance, object[] inputs, AsyncCallback callback, object state)
-            {
-                return inner.InvokeBegin(instance, inputs, callback, state);
-            }
-
-            public object InvokeEnd(object instance, out object[] outputs, IAsyncResult result)
-            {
-                return inner.InvokeEnd(instance, out outputs, result);
-            }
+            Gateway.Stop(service);
         }
     }
 }

@@ -31,8 +31,7 @@ namespace GalraNo.Hie.Gateway2.Tests
         {
             var supplier = new TcpListener(IPAddress.Loopback, Gateway.PixPort);
             supplier.Start();
-            Uri address;
-            ServiceHostBase host = Gateway.Open<IPatientService>(typeof(PatientService), out address);
+            Uri address = Gateway.Address("Patient");
             var factory = new ChannelFactory<IPatientService>(new BasicHttpBinding(), new EndpointAddress(address));
             try
             {
@@ -49,7 +48,6 @@ namespace GalraNo.Hie.Gateway2.Tests
             finally
             {
                 factory.Abort();
-                host.Close();
                 supplier.Stop();
             }
         }
@@ -105,8 +103,7 @@ namespace GalraNo.Hie.Gateway2.Tests
                 }
             });
             answering.Start();
-            Uri address;
-            ServiceHostBase host = Gateway.Open<IPatientService>(typeof(PatientService), out address);
+            Uri address = Gateway.Address("Patient");
             var factory = new ChannelFactory<IPatientService>(new BasicHttpBinding(), new EndpointAddress(address));
             try
             {
@@ -129,7 +126,6 @@ namespace GalraNo.Hie.Gateway2.Tests
             finally
             {
                 factory.Abort();
-                host.Close();
                 supplier.Stop();
                 shared.SetValue(null, null);
             }

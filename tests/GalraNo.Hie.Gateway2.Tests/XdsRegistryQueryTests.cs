@@ -48,8 +48,7 @@ namespace GalraNo.Hie.Gateway2.Tests
             registryHost.AddServiceEndpoint(typeof(DocumentRegistry_PortType), new CustomBinding(
                 new TextMessageEncodingBindingElement(MessageVersion.Soap12WSAddressing10, Encoding.UTF8), new HttpTransportBindingElement()), "");
             registryHost.Open();
-            Uri address;
-            ServiceHostBase gateway = Gateway.Open<IXdsService>(typeof(GalraNo.Hie.Gateway.XdsClientServices.XdsService), out address);
+            Uri address = Gateway.Address("XdsClientService");
             var factory = new ChannelFactory<IXdsService>(new BasicHttpBinding(), new EndpointAddress(address));
             try
             {
@@ -68,7 +67,6 @@ namespace GalraNo.Hie.Gateway2.Tests
             finally
             {
                 factory.Abort();
-                gateway.Close();
                 registryHost.Close();
             }
         }
