@@ -15,15 +15,15 @@ Public NotInheritable Class ZipCodeHelper
     Public Shared Sub FormatZipCodeTextBox(ByVal sZip As String, ByVal sCountry As String, ByVal oCtl As Object)
         If sZip Is Nothing Then sZip = String.Empty
         If sCountry = "USA" Then
-            If oCtl.Mask = "?????-????" And oCtl.CharacterTable = DigitTable Then Exit Sub
-            oCtl.Mask = "?????-????"
+            If oCtl.Mask = "99999-9999" And oCtl.CharacterTable = DigitTable Then Exit Sub
+            oCtl.Mask = "99999-9999"
             oCtl.MaxCharacters = 9
             oCtl.CharacterTable = DigitTable
             oCtl.UseUnderline = False
             oCtl.RawData = sZip
         Else
-            If oCtl.Mask = "???-???" Then Exit Sub
-            oCtl.Mask = "???-???"
+            If oCtl.Mask = "aaa-aaa" Then Exit Sub
+            oCtl.Mask = "aaa-aaa"
             oCtl.MaxCharacters = 6
             oCtl.CharacterTable = PostalTable
             oCtl.UseUnderline = False

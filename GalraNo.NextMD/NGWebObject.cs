@@ -102,6 +102,9 @@ namespace GalraNo.GaldaRel
                 case "ROW_ID":
                     Id = Convert.ToString(val);
                     break;
+                case "NAME":
+                    Name = Convert.ToString(val);
+                    break;
                 case "DELETE_IND":
                     DeleteInd = Convert.ToString(val);
                     break;
