@@ -31,24 +31,13 @@ namespace GalraNo.Interfaces.Tests
             Directory.Delete(work, true);
         }
 
-        /// <summary>
-        /// FtpClientBll's finalizer releases its handle through kernel32's CloseHandle, which Mono
-        /// does not have (DllNotFoundException on the finalizer thread ends the process), so the
-        /// tests keep the finalizer of every client they make from running.
-        /// </summary>
-        private static FtpClientBll NoFinalizer(FtpClientBll client)
-        {
-            GC.SuppressFinalize(client);
-            return client;
-        }
-
         [Fact]
         public void Upload_then_download_moves_the_file_both_ways()
         {
             string name = "rt" + Guid.NewGuid().ToString("N") + ".txt";
             string local = Path.Combine(work, "in", name);
             File.WriteAllText(local, "MSH|^~\\&|round trip");
-            FtpClientBll client = NoFinalizer(new FtpClientBll(User, Password, remote, Path.Combine(work, "out")));
+            FtpClientBll client = new FtpClientBll(User, Password, remote, Path.Combine(work, "out"));
 
             Assert.True(client.Upload(local));
             Assert.False(File.Exists(local));
@@ -62,10 +51,10 @@ namespace GalraNo.Interfaces.Tests
         [Fact]
         public void Download_refuses_a_name_outside_the_output_folder_and_a_missing_folder_throws()
         {
-            FtpClientBll client = NoFinalizer(new FtpClientBll(User, Password, remote, Path.Combine(work, "out")));
+            FtpClientBll client = new FtpClientBll(User, Password, remote, Path.Combine(work, "out"));
             Assert.False(client.Download("..\\escape.txt"));
 
-            FtpClientBll missing = NoFinalizer(new FtpClientBll(User, Password, "ftp://127.0.0.1:2121/nosuchfolder/", work));
+            FtpClientBll missing = new FtpClientBll(User, Password, "ftp://127.0.0.1:2121/nosuchfolder/", work);
             Assert.Throws<WebException>(() => missing.GetFileList());
         }
 
@@ -93,16 +82,14 @@ namespace GalraNo.Interfaces.Tests
             }
             finally
             {
-                // Stop() would also dispose the client, whose handle release is a Windows call.
-                agent.IsRunning = false;
+                agent.Stop();
                 thread.Join(5000);
-                NoFinalizer((FtpClientBll)typeof(FtpClient).GetField("ftpClientBll", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(agent));
             }
 
             Assert.Equal("Lab upload", uploaded.Agent);
             Assert.Equal(0, uploaded.Count);
             Assert.False(File.Exists(Path.Combine(work, "in", name)));
-            FtpClientBll check = NoFinalizer(new FtpClientBll(User, Password, remote, Path.Combine(work, "out")));
+            FtpClientBll check = new FtpClientBll(User, Password, remote, Path.Combine(work, "out"));
             Assert.True(check.Download(name));
             Assert.Equal("ORU", File.ReadAllText(Path.Combine(work, "out", name)));
         }
