@@ -375,7 +375,8 @@ Public Enum TransTypeFormat
     ngLongType = mmFormatInt
     INTEGER_TYPE = mmFormatInt
     [Integer] = mmFormatInt
-    iInteger = mmFormatInt
+    ' 113's payer load: the insured's first and last name at this column.
+    iInteger = ngName
     NumType = mmFormatInt
     xFORMATINTEGER = mmFormatInt
     SQLTinyint = mmFormatInt
@@ -565,7 +566,7 @@ Public Enum TransTypeFormat
     ITypeNoFormat = mmFormatText
     TransFormatNumber = mmFormatInt
     TransFormatText = mmFormatText
-    ' A user's name as first and last name (its one caller selects those two columns).
+    ' A person's name as first and last name (its callers select those two columns).
     ngName = 20007
     ngNoFormat = mmFormatText
     ngNumber = mmFormatInt
