@@ -13,15 +13,12 @@ Public NotInheritable Class NGCRRReportEngineDeclarations
         mmSQLManagedCareContract = Global.GalraNo.Epm.Components.Reports.Misc.ReportSQL.mmReportUseThisContract
     End Enum
 
-    ''' <summary>Column filter types; 134 ReportFilterType has none of these, so they take new values.</summary>
+    ''' <summary>
+    ''' Column filter types that 134 ReportFilterType does not hold (the column kinds that a column's own filter
+    ''' writes a WHERE for are 134's, as the filter screen sets them).
+    ''' </summary>
     Public Enum ReportFilterType
         mmAppointmentFilters = 201
-        mmCustomTextFilter = 202
-        mmDBDateFilter = 203
-        mmPersAcctLookupFilter = 204
-        mmSummTblCriteriaFilter = 205
-        mmResultCategoryFilter = 206
-        mmPersonCenterAddrLookupFilter = 207
     End Enum
 
     ''' <summary>Temp table types; 134 ReportTempTbls.</summary>

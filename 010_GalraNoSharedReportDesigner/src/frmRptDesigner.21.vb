@@ -158,9 +158,9 @@ Partial Public Class frmRptDesigner
                 Select Case macColumns(iCount).FilterType
                     Case NGCRRReportEngineDeclarations.ReportFilterType.mmAppointmentFilters
                         'SQL statement shortened for Appointment filters
-                    Case NGCRRReportEngineDeclarations.ReportFilterType.mmCustomTextFilter, NGCRRReportEngineDeclarations.ReportFilterType.mmDBDateFilter,
-                         NGCRRReportEngineDeclarations.ReportFilterType.mmPersAcctLookupFilter, NGCRRReportEngineDeclarations.ReportFilterType.mmSummTblCriteriaFilter,
-                         NGCRRReportEngineDeclarations.ReportFilterType.mmResultCategoryFilter, NGCRRReportEngineDeclarations.ReportFilterType.mmPersonCenterAddrLookupFilter
+                    Case ReportFilterType.mmReportDateType, ReportFilterType.mmReportNumericType, ReportFilterType.mmReportBooleanType,
+                         ReportFilterType.mmReportMoneyType, ReportFilterType.mmReportCharType, ReportFilterType.mmReportDecimalType,
+                         ReportFilterType.mmReportDateTimeType
                         'Construct the where clauses for appropriate filters
 
                         'Summary Shortcircuit

@@ -220,7 +220,7 @@ Public Enum AddRemoveSearchMode
     DensityFlag = 9912
     Diag_Proc_Code = 9913
     Discount_Schedule = 9914
-    Facility = 9915
+    Facility = ngResources
     FacilityGroup = 9916
     FacilityGroupType = 9917
     FinancialContract = 9918
