@@ -191,6 +191,7 @@ Public Class MITAREXShared
     Public Sub MMRptPersonEmployers(Optional ByRef sMode As String = "", _
                            Optional ByRef sSource2ID As String = Nothing, _
                            Optional ByRef sSource3ID As String = Nothing)
+        modReportListings.MMRptPersonEmployers(sMode, sSource2ID, sSource3ID)
 
     End Sub
 
@@ -200,6 +201,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the A/R Insurance Aging Analysis report.
     ' ********************************************************************************
     Public Sub MMRptInsuranceAgingAnalysis()
+        modReportListings.MMRptInsuranceAgingAnalysis()
 
     End Sub
 
@@ -208,6 +210,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the balancing report.
     ' ********************************************************************************
     Public Sub MMRptBalancing()
+        modReportListings.MMRptBalancing()
 
     End Sub
 
@@ -216,6 +219,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the aging categories report.
     ' ********************************************************************************
     Public Sub MMRptAgingCategories()
+        modReportListings.MMRptAgingCategories()
 
     End Sub
 
@@ -224,6 +228,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the A/R Period Summary Report.
     ' ********************************************************************************
     Public Sub MMRptARPeriodSummary(ByRef bPrimPayer As Boolean)
+        modReportListings.MMRptARPeriodSummary(bPrimPayer:=bPrimPayer, bEncRateMode:=Nothing)
 
     End Sub
 
@@ -232,6 +237,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the A/R Collection Receivable Report
     ' ********************************************************************************
     Public Sub MMRptCollectionReceivable(ByRef bPrimPayer As Boolean, ByRef sReportName As String)
+        modReportListings.MMRptCollectionReceivable(bPrimPayer, sReportName)
 
     End Sub
 
@@ -240,6 +246,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Provider Productivity RVU Report
     ' ********************************************************************************
     Public Sub MMRptProviderProdRVU()
+        modReportListings.MMRptProviderProdRVU()
 
     End Sub
 
@@ -248,6 +255,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Account Summary report.
     ' ********************************************************************************
     Public Sub MMRptAccountSummary()
+        modReportListings.MMRptAccountSummary()
 
     End Sub
 
@@ -256,6 +264,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the A/R Financial Aging Categories by Encounter report.
     ' ********************************************************************************
     Public Sub MMRptATBFinAgingCategoriesByEncounter()
+        modReportListings.MMRptATBFinAgingCategoriesByEncounter()
 
     End Sub
 
@@ -265,6 +274,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Kepts appointment report
     ' ********************************************************************************
     Public Sub MMRptKeptAppointments()
+        modReportListings.MMRptKeptAppointments()
 
     End Sub
 
@@ -273,6 +283,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Provider Group report.
     ' ********************************************************************************
     Public Sub MMRptProviderGroupList()
+        modReportListings.MMRptProviderGroupList()
 
     End Sub
 
@@ -289,6 +300,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Provider Upin List report.
     ' ********************************************************************************
     Public Sub MMRptProviderUpinList()
+        modReportListings.MMRptProviderUpinList()
 
     End Sub
 
@@ -297,6 +309,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Resource list report.
     ' ********************************************************************************
     Public Sub MMRptResourceList()
+        modReportListings.MMRptResourceList()
 
     End Sub
 
@@ -305,6 +318,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Event list report.
     ' ********************************************************************************
     Public Sub MMRptEventList()
+        modReportListings.MMRptEventList()
 
     End Sub
 
@@ -313,6 +327,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Category list report.
     ' ********************************************************************************
     Public Sub MMRptCategoryList()
+        modReportListings.MMRptCategoryList()
 
     End Sub
 
@@ -322,6 +337,7 @@ Public Class MITAREXShared
     '   Inputs: sValue - text id to lookup report parameters
     ' ********************************************************************************
     Public Sub MMRptPatientChartDemo(Optional ByRef sValue As String = "")
+        modReportListings.MMRptPatientChartDemo(sValue)
 
     End Sub
 
@@ -330,6 +346,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Daily Appointment list report.
     ' ********************************************************************************
     Public Sub MMRptDailyApptList()
+        modReportListings.MMRptDailyApptList()
 
     End Sub
 
@@ -338,6 +355,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Adjustments assessed by Payer report.
     ' ********************************************************************************
     Public Sub MMRptAdjustments()
+        modReportListings.MMRptAdjustments()
 
     End Sub
 
@@ -346,6 +364,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Adjustments with Primary Payer report.
     ' ********************************************************************************
     Public Sub MMRptAdjustmentsPrimaryPayer()
+        modReportListings.MMRptAdjustmentsPrimaryPayer()
 
     End Sub
 
@@ -354,6 +373,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the refunds with primary payer report
     ' ********************************************************************************
     Public Sub MMRptRefundsPrimaryPayer()
+        modReportListings.MMRptRefundsPrimaryPayer()
 
     End Sub
 
@@ -362,6 +382,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the payments with primary payer report
     ' ********************************************************************************
     Public Sub MMRptPaymentsPrimaryPayer()
+        modReportListings.MMRptPaymentsPrimaryPayer()
 
     End Sub
 
@@ -371,6 +392,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Eligibility Referral report.
     ' ********************************************************************************
     Public Sub MMRptEligReferral()
+        modReportListings.MMRptEligReferral()
 
     End Sub
 
@@ -379,6 +401,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Payments assessed by Payer report.
     ' ********************************************************************************
     Public Sub MMRptPayments()
+        modReportListings.MMRptPayments()
 
     End Sub
 
@@ -387,6 +410,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Adjustments with Line Item Reason Code report.
     ' ********************************************************************************
     Public Sub MMRptAdjustmentsWithLnItmRsnCd()
+        modReportListings.MMRptAdjustmentsWithLnItmRsnCd()
 
     End Sub
 
@@ -395,6 +419,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Adjustments with Transaction Reason Code report.
     ' ********************************************************************************
     Public Sub MMRptAdjustmentsWithTransRsnCd()
+        modReportListings.MMRptAdjustmentsWithTransRsnCd()
 
     End Sub
 
@@ -403,6 +428,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Payments with Line Item Reason Code report.
     ' ********************************************************************************
     Public Sub MMRptPaymentsWithLnItmRsnCd()
+        modReportListings.MMRptPaymentsWithLnItmRsnCd()
 
     End Sub
 
@@ -411,6 +437,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Payments with Transaction Reason Code report.
     ' ********************************************************************************
     Public Sub MMRptPaymentsWithTransRsnCd()
+        modReportListings.MMRptPaymentsWithTransRsnCd()
 
     End Sub
 
@@ -419,6 +446,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Refunds with Line Item Reason Code report.
     ' ********************************************************************************
     Public Sub MMRptRefundsWithLnItmRsnCd()
+        modReportListings.MMRptRefundsWithLnItmRsnCd()
 
     End Sub
 
@@ -427,6 +455,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Refunds with Transaction Reason Code report.
     ' ********************************************************************************
     Public Sub MMRptRefundsWithTransRsnCd()
+        modReportListings.MMRptRefundsWithTransRsnCd()
 
     End Sub
 
@@ -435,6 +464,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Refunds assessed by Payer report.
     ' ********************************************************************************
     Public Sub MMRptRefunds()
+        modReportListings.MMRptRefunds()
 
     End Sub
 
@@ -444,6 +474,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Charges assessed by Payer report.
     ' ********************************************************************************
     Public Sub MMRptCharges()
+        modReportListings.MMRptCharges()
 
     End Sub
 
@@ -452,6 +483,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Contractual Analysis report.
     ' ********************************************************************************
     Public Sub MMRptContractualAnalysis()
+        modReportListings.MMRptContractualAnalysis()
 
     End Sub
 
@@ -460,6 +492,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Monthly SIM Amount Transaction report.
     ' ********************************************************************************
     Public Sub MMRptMonthlySIMAmountTransactions()
+        modReportListings.MMRptMonthlySIMAmountTransactions(sValue:=Nothing)
 
     End Sub
 
@@ -468,6 +501,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Monthly SIM Transation by Source report.
     ' ********************************************************************************
     Public Sub MMRptMonthlySIMTransactionsSource()
+        modReportListings.MMRptMonthlySIMTransactionsSource()
 
     End Sub
 
@@ -476,6 +510,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Monthly Transaction Detail report.
     ' ********************************************************************************
     Public Sub MMRptMonthlyTransDetail()
+        modReportListings.MMRptMonthlyTransDetail()
 
     End Sub
 
@@ -484,6 +519,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Monthly Transaction Detail with Primary Payer report.
     ' ********************************************************************************
     Public Sub MMRptMonthlyTransDetailPrimaryPayer()
+        modReportListings.MMRptMonthlyTransDetailPrimaryPayer()
 
     End Sub
 
@@ -492,6 +528,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Monthly Transaction Summary report.
     ' ********************************************************************************
     Public Sub MMRptMonthlyTransSummary()
+        modReportListings.MMRptMonthlyTransSummary()
 
     End Sub
 
@@ -500,6 +537,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Activity Detail report.
     ' ********************************************************************************
     Public Sub MMRptActivityDetail()
+        modReportListings.MMRptActivityDetail()
 
     End Sub
 
@@ -508,6 +546,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Monthly Transactions Summary report.
     ' ********************************************************************************
     Public Sub MMRptMonthlyTransSummaryPrimaryPayer()
+        modReportListings.MMRptMonthlyTransSummaryPrimaryPayer()
 
     End Sub
 
@@ -522,6 +561,7 @@ Public Class MITAREXShared
     ByRef sLateFeePercVal As String, _
     ByRef sTempTableName As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptStatementLateFee(sPrint, sLateFeePercInd, sAmt, sLateFeePercVal, sTempTableName, oBBPReportSettings)
 
     End Sub
 
@@ -535,6 +575,7 @@ Public Class MITAREXShared
     ByRef sDatesUpdated As String, _
     ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptStatementRun(sBreak, sPrint, sCredit, sDatesUpdated, sTempTable, oBBPReportSettings)
 
     End Sub
 
@@ -544,6 +585,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the budget statement run report.
     ' ********************************************************************************
     Public Sub MMRptBudgetStatementRun(ByVal sDatesUpdated As String, ByVal sTempTable As String, Optional ByVal oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptBudgetStatementRun(sDatesUpdated, sTempTable, oBBPReportSettings)
 
     End Sub
 
@@ -552,6 +594,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the statistical analysis of appointments report.
     ' ********************************************************************************
     Public Sub MMRptStatAnalysisAppt()
+        modReportListings.MMRptStatAnalysisAppt()
 
     End Sub
 
@@ -560,6 +603,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the task list report.
     ' ********************************************************************************
     Public Sub MMRptTasks()
+        modReportListings.MMRptTasks(sValue:=Nothing)
 
     End Sub
 
@@ -568,6 +612,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the task analysis report
     ' ********************************************************************************
     Public Sub MMRptTaskAnalysis()
+        modReportListings.MMRptTaskAnalysis()
 
     End Sub
 
@@ -576,6 +621,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Downtime report.
     ' ********************************************************************************
     Public Sub MMRptDowntime()
+        modReportListings.MMRptDowntime()
 
     End Sub
 
@@ -584,6 +630,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the duplicate holding of health insurance numbers report.
     ' ********************************************************************************
     Public Sub MMRptDupHINs()
+        modReportListings.MMRptDupHINs()
 
     End Sub
 
@@ -592,6 +639,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the daily balance report.
     ' ********************************************************************************
     Public Sub MMRptDailyBalance()
+        modReportListings.MMRptDailyBalance()
 
     End Sub
 
@@ -600,6 +648,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the monthly deposit report.
     ' ********************************************************************************
     Public Sub MMRptMonthlyDeposit()
+        modReportListings.MMRptMonthlyDeposit()
 
     End Sub
 
@@ -608,6 +657,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Role listing report.
     ' ********************************************************************************
     Public Sub MMRptRoleListing()
+        modReportListings.MMRptRoleListing()
 
     End Sub
 
@@ -616,6 +666,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Group listing report.
     ' ********************************************************************************
     Public Sub MMRptGroupList()
+        modReportListings.MMRptGroupList()
 
     End Sub
 
@@ -624,6 +675,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the User listing report.
     ' ********************************************************************************
     Public Sub MMRptUserList()
+        modReportListings.MMRptUserList()
 
     End Sub
 
@@ -632,6 +684,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the provider listing report.
     ' ********************************************************************************
     Public Sub MMRptProvLicense()
+        modReportListings.MMRptProvLicense()
 
     End Sub
 
@@ -640,6 +693,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Sliding Fee Schedule report.
     ' ********************************************************************************
     Public Sub MMRptSlidingFeeMstr()
+        modReportListings.MMRptSlidingFeeMstr()
 
     End Sub
 
@@ -648,6 +702,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the EMR Manual Charge Processing History report.
     ' ********************************************************************************
     Public Sub MMRptEMRManualChargeProcessingHistory()
+        modReportListings.MMRptEMRManualChargeProcessingHistory()
 
     End Sub
 
@@ -656,6 +711,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Manual Charge Processing Pending report.
     ' ********************************************************************************
     Public Sub MMRptExtManualChargeProcessingPending()
+        modReportListings.MMRptExtManualChargeProcessingPending()
 
     End Sub
 
@@ -664,6 +720,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Manual Charge Processing History report.
     ' ********************************************************************************
     Public Sub MMRptExtManualChargeProcessingHistory()
+        modReportListings.MMRptExtManualChargeProcessingHistory()
 
     End Sub
 
@@ -672,6 +729,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Manual Charge Processing Pending report.
     ' ********************************************************************************
     Public Sub MMRptEMRManualChargeProcessingPending()
+        modReportListings.MMRptEMRManualChargeProcessingPending()
 
     End Sub
 
@@ -680,6 +738,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Alerts report.
     ' ********************************************************************************
     Public Sub MMRptAlerts()
+        modReportListings.MMRptAlerts()
 
     End Sub
 
@@ -688,6 +747,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Authorizations report.
     ' ********************************************************************************
     Public Sub MMRptAuthorizations()
+        modReportListings.MMRptAuthorizations()
 
     End Sub
 
@@ -696,6 +756,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Contract list report.
     ' ********************************************************************************
     Public Sub MMRptContractList()
+        modReportListings.MMRptContractList()
 
     End Sub
 
@@ -704,6 +765,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the submitter profile report.
     ' ********************************************************************************
     Public Sub MMRptSubmitterProfile()
+        modReportListings.MMRptSubmitterProfile()
 
     End Sub
 
@@ -712,6 +774,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Claim Edit Master report.
     ' ********************************************************************************
     Public Sub MMRptClaimEditMstr()
+        modReportListings.MMRptClaimEditMstr()
 
     End Sub
 
@@ -720,6 +783,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Dunning Message Master report.
     ' ********************************************************************************
     Public Sub MMRptDunningMsgMst()
+        modReportListings.MMRptDunningMsgMst()
 
     End Sub
 
@@ -729,6 +793,7 @@ Public Class MITAREXShared
     '   Inputs: sTempTable - temp table to load
     ' ********************************************************************************
     Public Sub MMRptWaitListSys(ByRef sTempTable As String)
+        modReportListings.MMRptWaitListSys(sTempTable)
 
     End Sub
 
@@ -737,6 +802,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Wait List Master ( deleted ) report.
     ' ********************************************************************************
     Public Sub MMRptWaitListMstr()
+        modReportListings.MMRptWaitListMstr()
 
     End Sub
 
@@ -745,6 +811,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Unapplied Transactions report.
     ' ********************************************************************************
     Public Sub MMRptUnappliedTrans()
+        modReportListings.MMRptUnappliedTrans()
 
     End Sub
 
@@ -753,6 +820,7 @@ Public Class MITAREXShared
     '  Purpose: Launch Contractual Library SIM list report.
     ' ********************************************************************************
     Public Sub MMRptSimList()
+        modReportListings.MMRptSimList()
 
     End Sub
 
@@ -761,6 +829,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Scheduling Information Module with Payer report.
     ' ********************************************************************************
     Public Sub MMRptSIMPayer()
+        modReportListings.MMRptSIMPayer()
 
     End Sub
 
@@ -769,6 +838,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Scheduling Information Module Groups Report.
     ' ********************************************************************************
     Public Sub MMRptSIMGroups(ByRef sLibraryID As String)
+        modReportListings.MMRptSIMGroups(sLibraryID)
 
     End Sub
 
@@ -777,6 +847,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the task-workgroup report.
     ' ********************************************************************************
     Public Sub MMRptTaskWorkgroups()
+        modReportListings.MMRptTaskWorkgroups()
 
     End Sub
 
@@ -785,6 +856,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Contractual Library CPT/RVU report.
     ' ********************************************************************************
     Public Sub MMRptLBCPTRVU()
+        modReportListings.MMRptLBCPTRVU()
 
     End Sub
 
@@ -793,6 +865,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Library GPCI report.
     ' ********************************************************************************
     Public Sub MMRptLBGPCI()
+        modReportListings.MMRptLBGPCI()
 
     End Sub
 
@@ -803,6 +876,7 @@ Public Class MITAREXShared
     '           sLibraryID - Id of the library
     ' ********************************************************************************
     Public Sub MMRptSIMExceptions(ByRef sLibraryID As String)
+        modReportListings.MMRptSIMExceptions(sLibraryID)
 
     End Sub
 
@@ -813,6 +887,7 @@ Public Class MITAREXShared
     '           sLibraryID - Id of the library
     ' ********************************************************************************
     Public Sub MMRptContractExceptions(ByRef sLibraryID As String)
+        modReportListings.MMRptContractExceptions(sLibraryID)
 
     End Sub
 
@@ -823,6 +898,7 @@ Public Class MITAREXShared
     '           sLibraryID - Id of the library
     ' ********************************************************************************
     Public Sub MMRptSIMExceptionDetails(ByRef sLibraryID As String)
+        modReportListings.MMRptSIMExceptionDetails(sLibraryID)
 
     End Sub
 
@@ -833,6 +909,7 @@ Public Class MITAREXShared
     '           sLibraryID - Id of the library
     ' ********************************************************************************
     Public Sub MMRptContractExceptionDetails(ByRef sLibraryID As String)
+        modReportListings.MMRptContractExceptionDetails(sLibraryID)
 
     End Sub
 
@@ -845,6 +922,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
     Public Sub MMRptElectRemitList(ByRef sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptElectRemitList(sTitle, sTempTable, oBBPReportSettings)
 
     End Sub
 
@@ -857,6 +935,7 @@ Public Class MITAREXShared
 
     Public Sub MMRptElectRemit5010List(ByRef sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptElectRemit5010List(sTitle, sTempTable, oBBPReportSettings)
 
     End Sub
 
@@ -867,6 +946,7 @@ Public Class MITAREXShared
     '           sTitle - Name of the template
     ' ********************************************************************************
     Public Sub MMRptElectRemitPatPay(ByRef sTitle As String, ByRef sTempTable As String)
+        modReportListings.MMRptElectRemitPatPay(sTitle, sTempTable)
 
     End Sub
 
@@ -875,6 +955,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Practice list report.
     ' ********************************************************************************
     Public Sub MMRptPracticeList()
+        modReportListings.MMRptPracticeList()
 
     End Sub
 
@@ -884,6 +965,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the collection sets list report.
     ' ********************************************************************************
     Public Sub MMRptCollectionList()
+        modReportListings.MMRptCollectionList()
 
     End Sub
 
@@ -892,6 +974,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the classification list report.
     ' ********************************************************************************
     Public Sub MMRptClassificationList()
+        modReportListings.MMRptClassificationList()
 
     End Sub
 
@@ -902,6 +985,7 @@ Public Class MITAREXShared
     Public Sub MMRptSigEvents(Optional ByRef sMode As String = "", _
                               Optional ByRef sSource2ID As String = Nothing, _
                               Optional ByRef sSource3ID As String = Nothing)
+        modReportListings.MMRptSigEvents(sMode, sSource2ID, sSource3ID)
 
     End Sub
 
@@ -911,6 +995,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Event Chain List report.
     ' ********************************************************************************
     Public Sub MMRptEventChainList()
+        modReportListings.MMRptEventChainList()
 
     End Sub
 
@@ -922,6 +1007,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
     Public Sub MMRptEncounters(ByRef sTitle As String, ByRef sStatus As String, _
         ByRef yDateRange As Byte)
+        modReportListings.MMRptEncounters(sTitle, sStatus, yDateRange)
 
     End Sub
 
@@ -931,6 +1017,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptEncounterRates(ByRef yDateRange As Byte)
+        modReportListings.MMRptEncounterRates(yDateRange)
 
     End Sub
 
@@ -940,6 +1027,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptUB92PayerLocationInfo()
+        modReportListings.MMRptUB92PayerLocationInfo()
 
     End Sub
 
@@ -949,6 +1037,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptCodeTables(ByRef sTitle As String, ByRef sCodeTableName As String)
+        modReportListings.MMRptCodeTables(sTitle, sCodeTableName)
 
     End Sub
 
@@ -958,6 +1047,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptMasterLists(ByRef sTitle As String, ByRef sMasterListName As String)
+        modReportListings.MMRptMasterLists(sTitle, sMasterListName)
 
     End Sub
 
@@ -967,6 +1057,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptAgencyMst()
+        modReportListings.MMRptAgencyMst()
 
     End Sub
 
@@ -976,6 +1067,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptEnterprise()
+        modReportListings.MMRptEnterprise()
 
     End Sub
 
@@ -985,6 +1077,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptFormat()
+        modReportListings.MMRptFormat()
 
     End Sub
 
@@ -994,6 +1087,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptModifier()
+        modReportListings.MMRptModifier()
 
     End Sub
 
@@ -1003,6 +1097,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptSIG()
+        modReportListings.MMRptSIG()
 
     End Sub
 
@@ -1012,6 +1107,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptUserImageDesc(Optional ByRef bEMRReport As Boolean = True)
+        modReportListings.MMRptUserImageDesc(bEMRReport)
 
     End Sub
 
@@ -1021,6 +1117,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptViewCategory()
+        modReportListings.MMRptViewCategory()
 
     End Sub
 
@@ -1031,6 +1128,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
 
     Public Sub MMRptRXUnits()
+        modReportListings.MMRptRXUnits()
 
     End Sub
 
@@ -1040,6 +1138,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptModifierCat()
+        modReportListings.MMRptModifierCat()
 
     End Sub
 
@@ -1049,6 +1148,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptModifierSrv()
+        modReportListings.MMRptModifierSrv()
 
     End Sub
 
@@ -1085,6 +1185,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptDefaultUserPrefsGeneral(ByRef sMode As String)
+        modReportListings.MMRptDefaultUserPrefsGeneral(sMode)
 
     End Sub
 
@@ -1094,6 +1195,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptDefaultUserPrefsScheduling(ByRef sMode As String)
+        modReportListings.MMRptDefaultUserPrefsScheduling(sMode)
 
     End Sub
 
@@ -1112,6 +1214,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptDiagStatusMst()
+        modReportListings.MMRptDiagStatusMst()
 
     End Sub
 
@@ -1121,6 +1224,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptLabResultSequenceMst()
+        modReportListings.MMRptLabResultSequenceMst()
 
     End Sub
 
@@ -1139,6 +1243,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptDocumentTypes()
+        modReportListings.MMRptDocumentTypes()
 
     End Sub
 
@@ -1149,6 +1254,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptRemoteScanning()
+        modReportListings.MMRptRemoteScanning()
     End Sub
 
 
@@ -1158,6 +1264,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptStorageLocations()
+        modReportListings.MMRptStorageLocations()
     End Sub
 
 
@@ -1167,6 +1274,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptScanTemplates()
+        modReportListings.MMRptScanTemplates()
     End Sub
 
 
@@ -1176,6 +1284,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptRemoteConnections()
+        modReportListings.MMRptRemoteConnections()
     End Sub
 
     ' ********************************************************************************
@@ -1184,6 +1293,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptWorkGroups()
+        modReportListings.MMRptWorkGroups()
     End Sub
 
     ' ********************************************************************************
@@ -1192,6 +1302,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptDocumentFields()
+        modReportListings.MMRptDocumentFields()
     End Sub
 
 
@@ -1201,6 +1312,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptQuickIndex()
+        modReportListings.MMRptQuickIndex()
     End Sub
 
 
@@ -1210,6 +1322,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptHotKeys()
+        modReportListings.MMRptHotKeys()
     End Sub
 
 
@@ -1219,6 +1332,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptMedicationDiagMst()
+        modReportListings.MMRptMedicationDiagMst()
     End Sub
 
 
@@ -1228,6 +1342,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptMedicationPayerMst()
+        modReportListings.MMRptMedicationPayerMst()
     End Sub
 
 
@@ -1237,6 +1352,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptMedicationProviderMst()
+        modReportListings.MMRptMedicationProviderMst()
     End Sub
 
 
@@ -1246,6 +1362,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptLabTestGroupMst()
+        modReportListings.MMRptLabTestGroupMst()
     End Sub
 
 
@@ -1255,6 +1372,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptLabTestMst()
+        modReportListings.MMRptLabTestMst()
     End Sub
 
 
@@ -1264,6 +1382,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptICDCategoryMst()
+        modReportListings.MMRptICDCategoryMst()
     End Sub
 
     ' ********************************************************************************
@@ -1272,6 +1391,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptLabResultNotifyMst()
+        modReportListings.MMRptLabResultNotifyMst()
     End Sub
 
 
@@ -1281,6 +1401,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptLabComponentMst()
+        modReportListings.MMRptLabComponentMst()
     End Sub
 
 
@@ -1290,6 +1411,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptPharmacyMst()
+        modReportListings.MMRptPharmacyMst()
     End Sub
 
 
@@ -1299,6 +1421,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptTaxonomyMst()
+        modReportListings.MMRptTaxonomyMst()
     End Sub
 
 
@@ -1308,6 +1431,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptAddressChange(ByRef sRunInfo As String)
+        modReportListings.MMRptAddressChange(sRunInfo)
     End Sub
 
 
@@ -1317,6 +1441,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptTaskTypeMst()
+        modReportListings.MMRptTaskTypeMst()
 
     End Sub
 
@@ -1327,6 +1452,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
     Public Sub MMRptException(ByRef sTempTableName As String, _
         Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptException(sTempTableName, oBBPReportSettings)
 
     End Sub
 
@@ -1338,6 +1464,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptCPT4Mst(ByRef sSortByDesc As String)
+        modReportListings.MMRptCPT4Mst(sSortByDesc)
 
     End Sub
 
@@ -1349,6 +1476,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptICD9CMMst(ByRef sSortByDesc As String)
+        modReportListings.MMRptICD9CMMst(sSortByDesc)
 
     End Sub
 
@@ -1358,6 +1486,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptDiagnosis()
+        modReportListings.MMRptDiagnosis(sOption:=Nothing)
 
     End Sub
 
@@ -1367,6 +1496,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptReasonCode()
+        modReportListings.MMRptReasonCode()
 
     End Sub
 
@@ -1376,6 +1506,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptPlaceOfService()
+        modReportListings.MMRptPlaceOfService()
 
     End Sub
 
@@ -1385,6 +1516,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptTypeOfService()
+        modReportListings.MMRptTypeOfService()
 
     End Sub
 
@@ -1394,6 +1526,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptClaimPrinting()
+        modReportListings.MMRptClaimPrinting()
 
     End Sub
 
@@ -1403,6 +1536,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptEmployer()
+        modReportListings.MMRptEmployer()
 
     End Sub
 
@@ -1412,6 +1546,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptLocation()
+        modReportListings.MMRptLocation()
 
     End Sub
 
@@ -1421,6 +1556,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptGroup()
+        modReportListings.MMRptGroup()
 
     End Sub
 
@@ -1430,6 +1566,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptReportType()
+        modReportListings.MMRptReportType()
 
     End Sub
 
@@ -1439,6 +1576,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptTransCodes()
+        modReportListings.MMRptTransCodes()
 
     End Sub
 
@@ -1448,6 +1586,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptZip()
+        modReportListings.MMRptZip()
 
     End Sub
 
@@ -1459,6 +1598,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
     Public Sub MMRptElectronicSend(ByVal sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptElectronicSend(sTitle, sTempTable, oBBPReportSettings)
 
     End Sub
 
@@ -1468,6 +1608,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
     Public Sub MMRptBatchPosting(ByRef sBatchNbr As String, ByRef sBatchDate As String, _
     ByRef sSubBatchNbr As String, Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptBatchPosting(sBatchNbr:=sBatchNbr, sBatchDate:=sBatchDate, sSubBatchNbr:=sSubBatchNbr, bEntGrouping:=Nothing, oBBPReportSettings:=oBBPReportSettings)
 
     End Sub
 
@@ -1476,6 +1617,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the charge balance report.
     ' ********************************************************************************
     Public Sub MMRptChargeBalance()
+        modReportListings.MMRptChargeBalance()
 
     End Sub
 
@@ -1485,6 +1627,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptInsuranceSummary()
+        modReportListings.MMRptInsuranceSummary()
 
     End Sub
 
@@ -1493,6 +1636,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the claim status report.
     ' ********************************************************************************
     Public Sub MMRptClaimProdStatus(ByRef sTmpTbl As String, ByRef sMode As String, ByRef bClaimInMemory As Boolean, Optional ByRef bAutoFlow As Boolean = False, Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing, Optional ByRef sButtonType As String = Nothing)
+        modReportListings.MMRptClaimProdStatus(sTmpTbl:=sTmpTbl, sMode:=sMode, bClaimInMemory:=bClaimInMemory, bAutoFlow:=bAutoFlow, oBBPReportSettings:=oBBPReportSettings, sButtonType:=sButtonType)
 
     End Sub
 
@@ -1503,6 +1647,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptOutsource(ByRef sTmpTbl As String)
+        modReportListings.MMRptOutsource(sTmpTbl)
 
     End Sub
 
@@ -1512,6 +1657,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptTransValidate()
+        modReportListings.MMRptTransValidate()
 
     End Sub
 
@@ -1521,6 +1667,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptInsuranceDetail()
+        modReportListings.MMRptInsuranceDetail()
 
     End Sub
 
@@ -1529,16 +1676,17 @@ Public Class MITAREXShared
     '  Purpose: Launch the data integrity report.
     ' ********************************************************************************
     Public Sub MMRptDataIntegrity(ByRef sTitle As String)
+        modReportListings.MMRptDataIntegrity(sTitle)
 
     End Sub
 
 
     ''' <summary>
     ''' This public method is reached only through the class type. A call through INGEPMCShared runs
-    ''' MMRptManagedCare1 instead, which has its own empty body, so anything added here stays
-    ''' invisible to COM callers until it is added there as well.
+    ''' MMRptManagedCare1 instead, which hands on to the same listing.
     ''' </summary>
     Public Sub MMRptManagedCare()
+        modReportListings.MMRptManagedCare()
 
     End Sub
 
@@ -1548,6 +1696,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptClaimsMediaType()
+        modReportListings.MMRptClaimsMediaType()
 
     End Sub
 
@@ -1557,6 +1706,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the preregistration list report.
     ' ********************************************************************************
     Public Sub MMRptPreList(ByRef sEffDate As String, ByRef sAgency As String)
+        modReportListings.MMRptPreList(sEffDate:=sEffDate, sAgency:=sAgency)
 
     End Sub
 
@@ -1565,6 +1715,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the transaction override report.
     ' ********************************************************************************
     Public Sub MMRptTransactionOverride(ByRef sTransTmpTbl As String)
+        modReportListings.MMRptTransactionOverride(sTransTmpTbl)
 
     End Sub
 
@@ -1573,6 +1724,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Payer with Contractual Information report.
     ' ********************************************************************************
     Public Sub MMRptPayerWithContractInfo()
+        modReportListings.MMRptPayerWithContractInfo()
 
     End Sub
 
@@ -1581,6 +1733,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Payer List report.
     ' ********************************************************************************
     Public Sub MMRptPayerList()
+        modReportListings.MMRptPayerList()
 
     End Sub
 
@@ -1589,6 +1742,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Person Payer List report.
     ' ********************************************************************************
     Public Sub MMRptPersonPayerList()
+        modReportListings.MMRptPersonPayerList()
 
     End Sub
 
@@ -1597,6 +1751,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Patient Active Insurance report.
     ' ********************************************************************************
     Public Sub MMRptPatientInsurance()
+        modReportListings.MMRptPatientInsurance()
 
     End Sub
 
@@ -1605,6 +1760,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Patient Recall report.
     ' ********************************************************************************
     Public Sub MMRptPatientRecall()
+        modReportListings.MMRptPatientRecall()
 
     End Sub
 
@@ -1613,6 +1769,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Patient Admission Worklist Summary report.
     ' ********************************************************************************
     Public Sub MMRptDocuscanSummary()
+        modReportListings.MMRptDocuscanSummary()
 
     End Sub
 
@@ -1621,6 +1778,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Recall Plan Master report.
     ' ********************************************************************************
     Public Sub MMRptRecallPlanMstr()
+        modReportListings.MMRptRecallPlanMstr()
 
     End Sub
 
@@ -1629,6 +1787,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Revenue Codes report.
     ' ********************************************************************************
     Public Sub MMRptRevenueCodes()
+        modReportListings.MMRptRevenueCodes()
 
     End Sub
 
@@ -1637,6 +1796,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Marketplaces Plans report.
     ' ********************************************************************************
     Public Sub MMRptMarketPlans()
+        modReportListings.MMRptMarketPlans()
 
     End Sub
 
@@ -1645,6 +1805,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the patient status (Pre-admission, etc.) report.
     ' ********************************************************************************
     Public Sub MMRptPatientStatus()
+        modReportListings.MMRptPatientStatus()
 
     End Sub
 
@@ -1676,6 +1837,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Eligibility Referral Process report.
     ' ********************************************************************************
     Public Sub MMRptEligRefProcess(ByRef sTempTable As String)
+        modReportListings.MMRptEligRefProcess(sTempTable)
 
     End Sub
 
@@ -1685,12 +1847,16 @@ Public Class MITAREXShared
     ''' each with its own body.
     ''' </summary>
     Public Sub MMRptSpecialtyMstr()
+        modReportListings.MMRptSpecialtyMstr()
     End Sub
     Public Sub MMRptDMEMstr()
+        modReportListings.MMRptDMEMstr()
     End Sub
     Public Sub MMRptDMEMstrPractice()
+        modReportListings.MMRptDMEMstrPractice()
     End Sub
     Public Sub MMRptDMEMstrPayer()
+        modReportListings.MMRptDMEMstrPayer()
     End Sub
     Public Sub MMRptDMEMstrPayerPractice()
     End Sub
@@ -1703,6 +1869,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptSIMGlobalUpdateList(ByRef sTempTbl As String)
+        modReportListings.MMRptSIMGlobalUpdateList(sTempTbl)
 
     End Sub
 
@@ -1712,6 +1879,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptSIMRVUUpdList(ByRef sTempTbl As String)
+        modReportListings.MMRptSIMRVUUpdList(sTempTbl:=sTempTbl, sRVULabels:=Nothing)
 
     End Sub
 
@@ -1722,6 +1890,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptContractGlobalUpdList(ByRef sTempTbl As String, ByRef bFacility As Boolean)
+        modReportListings.MMRptContractGlobalUpdList(sTempTbl, bFacility)
 
     End Sub
 
@@ -1732,6 +1901,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptPayerPracSecRefs()
+        modReportListings.MMRptPayerPracSecRefs()
 
     End Sub
 
@@ -1741,6 +1911,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptPayerMstrSecRefs()
+        modReportListings.MMRptPayerMstrSecRefs()
 
     End Sub
 
@@ -1752,6 +1923,7 @@ Public Class MITAREXShared
     Public Sub MMRptGeneralStatements(Optional ByRef sMode As String = "", _
                           Optional ByRef sSource2ID As String = Nothing, _
                           Optional ByRef sSource3ID As String = Nothing)
+        modReportListings.MMRptGeneralStatements(sMode, sSource2ID, sSource3ID)
 
     End Sub
 
@@ -1761,6 +1933,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Claim Request report.
     ' ********************************************************************************
     Public Sub MMRptClaimRequests()
+        modReportListings.MMRptClaimRequests()
 
     End Sub
 
@@ -1770,6 +1943,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptElectAcknowledgementAcceptance(ByRef sTitle As String, ByRef sTempTableName As String)
+        modReportListings.MMRptElectAcknowledgementAcceptance(sTitle:=sTitle, sTempTableName:=sTempTableName)
 
     End Sub
     ' ********************************************************************************
@@ -1778,6 +1952,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptElectAcknowledgementList(ByRef sTitle As String, ByRef sTempTableName As String)
+        modReportListings.MMRptElectAcknowledgementList(sTitle:=sTitle, sTempTableName:=sTempTableName)
 
     End Sub
     ' ********************************************************************************
@@ -1786,6 +1961,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptElectAcknowledgement5010List(ByRef sTitle As String, ByRef sTempTableName As String)
+        modReportListings.MMRptElectAcknowledgement5010List(sTitle:=sTitle, sTempTableName:=sTempTableName)
 
     End Sub
     ' ********************************************************************************
@@ -1795,6 +1971,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
     Public Sub MMRptClaimStatus(ByRef sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptClaimStatus(sTitle, sTempTable, oBBPReportSettings)
 
     End Sub
 
@@ -1805,6 +1982,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptClaimStatus4050(ByRef sTitle As String, ByRef sTempTable As String)
+        modReportListings.MMRptClaimStatus4050(sTitle:=sTitle, sTempTable:=sTempTable)
 
     End Sub
 
@@ -1815,6 +1993,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
     Public Sub MMRptEligibilitySubmit(ByRef sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptEligibilitySubmit(sTitle, sTempTable, oBBPReportSettings)
 
     End Sub
     ' ********************************************************************************
@@ -1824,6 +2003,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
     Public Sub MMRptEligibilityResponse(ByRef sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing)
+        modReportListings.MMRptEligibilityResponse(sTitle, sTempTable, oBBPReportSettings)
 
     End Sub
     ' ********************************************************************************
@@ -1835,6 +2015,7 @@ Public Class MITAREXShared
             Optional ByVal sPrinterName As String = Nothing, _
             Optional ByVal sExportFileName As String = Nothing, _
             Optional ByVal sExportFormat As String = "ASCII")
+        modReportListings.MMRpt275ClaimCreate(sTitle, sTempTableName, sPrinterName, sExportFileName, sExportFormat)
 
     End Sub
     ' ********************************************************************************
@@ -1844,6 +2025,7 @@ Public Class MITAREXShared
     ' ********************************************************************************
 
     Public Sub MMRptICSBatchStatusReport()
+        modReportListings.MMRptICSBatchStatusReport()
 
     End Sub
     ' ********************************************************************************
@@ -1852,6 +2034,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptICSUnfiledDocumentsReport()
+        modReportListings.MMRptICSUnfiledDocumentsReport()
 
     End Sub
     ' ********************************************************************************
@@ -1860,6 +2043,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptICSProviderSigReport()
+        modReportListings.MMRptICSProviderSigReport()
 
     End Sub
 
@@ -1871,6 +2055,7 @@ Public Class MITAREXShared
     Public Sub MMRptICSSigEvents(Optional ByRef sMode As String = "", _
                                   Optional ByRef sSource2ID As String = Nothing, _
                                   Optional ByRef sSource3ID As String = Nothing)
+        modReportListings.MMRptICSSigEvents(sMode, sSource2ID, sSource3ID)
     End Sub
     ' ********************************************************************************
     '   Method: MMRptICSProductivityFiled
@@ -1878,6 +2063,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptICSProductivityFiled()
+        modReportListings.MMRptICSProductivityFiled()
     End Sub
     ' ********************************************************************************
     '   Method: MMRptICSProductivityScanned
@@ -1885,6 +2071,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptICSProductivityScanned()
+        modReportListings.MMRptICSProductivityScanned()
     End Sub
     ' ********************************************************************************
     '   Method: MMRptRemittanceProfile
@@ -1892,6 +2079,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptRemittanceProfile()
+        modReportListings.MMRptRemittanceProfile()
     End Sub
 
     ' ********************************************************************************
@@ -1900,6 +2088,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptEligibilityProfile()
+        modReportListings.MMRptEligibilityProfile()
     End Sub
 
     ' ********************************************************************************
@@ -1908,6 +2097,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptStatementMessages()
+        modReportListings.MMRptStatementMessages()
     End Sub
 
     ' ********************************************************************************
@@ -1916,6 +2106,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptStatementLibrary()
+        modReportListings.MMRptStatementLibrary()
     End Sub
 
     ' ********************************************************************************
@@ -1924,6 +2115,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptStatementParameterMappings()
+        modReportListings.MMRptStatementParameterMappings()
     End Sub
 
     ' ********************************************************************************
@@ -1932,6 +2124,7 @@ Public Class MITAREXShared
     '    Calls: None
     ' ********************************************************************************
     Public Sub MMRptEncRateBilling()
+        modReportListings.MMRptEncRateBilling()
 
     End Sub
 
@@ -1940,6 +2133,7 @@ Public Class MITAREXShared
     ''' value comes back exactly as passed.
     ''' </summary>
     Public Sub MMRptBudgetLetters(ByRef sBudgetStatus As String)
+        modReportListings.MMRptBudgetLetters(sBudgetStatus)
 
     End Sub
 
@@ -1948,14 +2142,17 @@ Public Class MITAREXShared
     ''' on the member called.
     ''' </summary>
     Public Sub MMRptBudgetPlans()
+        modReportListings.MMRptBudgetPlans()
 
     End Sub
 
     Public Sub MMRptBudgetReestablish()
+        modReportListings.MMRptBudgetReestablish()
 
     End Sub
 
     Public Sub MMRptBudgetPrelist()
+        modReportListings.MMRptBudgetPrelist()
 
     End Sub
 
@@ -1977,6 +2174,7 @@ Public Class MITAREXShared
             Optional ByVal sPrinterName As String = Nothing, _
             Optional ByVal sExportFileName As String = Nothing, _
             Optional ByVal sExportFormat As String = "ASCII") Implements INGEPMCShared.MMRpt275ClaimCreate
+        modReportListings.MMRpt275ClaimCreate(sTitle, sTempTableName, sPrinterName, sExportFileName, sExportFormat)
     End Sub
 
     ''' <summary>
@@ -1984,15 +2182,18 @@ Public Class MITAREXShared
     ''' parameterless member in this region.
     ''' </summary>
     Public Sub MMRptAccountSummary1() Implements INGEPMCShared.MMRptAccountSummary
+        modReportListings.MMRptAccountSummary()
     End Sub
 
     Public Sub MMRptActivityDetail1() Implements INGEPMCShared.MMRptActivityDetail
+        modReportListings.MMRptActivityDetail()
     End Sub
 
     ''' <summary>
     ''' sRunInfo is required and ByRef, and it comes back unchanged.
     ''' </summary>
     Public Sub MMRptAddressChange1(ByRef sRunInfo As String) Implements INGEPMCShared.MMRptAddressChange
+        modReportListings.MMRptAddressChange(sRunInfo)
     End Sub
 
     ''' <summary>
@@ -2000,24 +2201,31 @@ Public Class MITAREXShared
     ''' arguments. Which variant runs is chosen only by the member name called.
     ''' </summary>
     Public Sub MMRptAdjustments1() Implements INGEPMCShared.MMRptAdjustments
+        modReportListings.MMRptAdjustments()
     End Sub
 
     Public Sub MMRptAdjustmentsPrimaryPayer1() Implements INGEPMCShared.MMRptAdjustmentsPrimaryPayer
+        modReportListings.MMRptAdjustmentsPrimaryPayer()
     End Sub
 
     Public Sub MMRptAdjustmentsWithLnItmRsnCd1() Implements INGEPMCShared.MMRptAdjustmentsWithLnItmRsnCd
+        modReportListings.MMRptAdjustmentsWithLnItmRsnCd()
     End Sub
 
     Public Sub MMRptAdjustmentsWithTransRsnCd1() Implements INGEPMCShared.MMRptAdjustmentsWithTransRsnCd
+        modReportListings.MMRptAdjustmentsWithTransRsnCd()
     End Sub
 
     Public Sub MMRptAgencyMst1() Implements INGEPMCShared.MMRptAgencyMst
+        modReportListings.MMRptAgencyMst()
     End Sub
 
     Public Sub MMRptAgingCategories1() Implements INGEPMCShared.MMRptAgingCategories
+        modReportListings.MMRptAgingCategories()
     End Sub
 
     Public Sub MMRptAlerts1() Implements INGEPMCShared.MMRptAlerts
+        modReportListings.MMRptAlerts()
     End Sub
 
     Public Sub MMRptAllergyMst1() Implements INGEPMCShared.MMRptAllergyMst
@@ -2031,18 +2239,22 @@ Public Class MITAREXShared
     ''' The two members cannot be swapped at a call site.
     ''' </summary>
     Public Sub MMRptARPeriodSummary1(ByRef bPrimPayer As Boolean) Implements INGEPMCShared.MMRptARPeriodSummary
+        modReportListings.MMRptARPeriodSummary(bPrimPayer:=bPrimPayer, bEncRateMode:=Nothing)
     End Sub
 
     Public Sub MMRptATBFinAgingCategoriesByEncounter1() Implements INGEPMCShared.MMRptATBFinAgingCategoriesByEncounter
+        modReportListings.MMRptATBFinAgingCategoriesByEncounter()
     End Sub
 
     Public Sub MMRptAuthorizations1() Implements INGEPMCShared.MMRptAuthorizations
+        modReportListings.MMRptAuthorizations()
     End Sub
 
     Public Sub MMRptAutoFlowSequences1() Implements INGEPMCShared.MMRptAutoFlowSequences
     End Sub
 
     Public Sub MMRptBalancing1() Implements INGEPMCShared.MMRptBalancing
+        modReportListings.MMRptBalancing()
     End Sub
 
     ''' <summary>
@@ -2051,6 +2263,7 @@ Public Class MITAREXShared
     ''' </summary>
     Public Sub MMRptBatchPosting1(ByRef sBatchNbr As String, ByRef sBatchDate As String, _
     ByRef sSubBatchNbr As String, Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptBatchPosting
+        modReportListings.MMRptBatchPosting(sBatchNbr:=sBatchNbr, sBatchDate:=sBatchDate, sSubBatchNbr:=sSubBatchNbr, bEntGrouping:=Nothing, oBBPReportSettings:=oBBPReportSettings)
     End Sub
 
     ''' <summary>
@@ -2058,15 +2271,19 @@ Public Class MITAREXShared
     ''' all.
     ''' </summary>
     Public Sub MMRptBudgetLetters1(ByRef sBudgetStatus As String) Implements INGEPMCShared.MMRptBudgetLetters
+        modReportListings.MMRptBudgetLetters(sBudgetStatus)
     End Sub
 
     Public Sub MMRptBudgetPlans1() Implements INGEPMCShared.MMRptBudgetPlans
+        modReportListings.MMRptBudgetPlans()
     End Sub
 
     Public Sub MMRptBudgetPrelist1() Implements INGEPMCShared.MMRptBudgetPrelist
+        modReportListings.MMRptBudgetPrelist()
     End Sub
 
     Public Sub MMRptBudgetReestablish1() Implements INGEPMCShared.MMRptBudgetReestablish
+        modReportListings.MMRptBudgetReestablish()
     End Sub
 
     ''' <summary>
@@ -2075,21 +2292,27 @@ Public Class MITAREXShared
     ''' oBBPReportSettings passes Nothing.
     ''' </summary>
     Public Sub MMRptBudgetStatementRun1(ByVal sDatesUpdated As String, ByVal sTempTable As String, Optional ByVal oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptBudgetStatementRun
+        modReportListings.MMRptBudgetStatementRun(sDatesUpdated, sTempTable, oBBPReportSettings)
     End Sub
 
     Public Sub MMRptCategoryList1() Implements INGEPMCShared.MMRptCategoryList
+        modReportListings.MMRptCategoryList()
     End Sub
 
     Public Sub MMRptChargeBalance1() Implements INGEPMCShared.MMRptChargeBalance
+        modReportListings.MMRptChargeBalance()
     End Sub
 
     Public Sub MMRptCharges1() Implements INGEPMCShared.MMRptCharges
+        modReportListings.MMRptCharges()
     End Sub
 
     Public Sub MMRptClaimEditMstr1() Implements INGEPMCShared.MMRptClaimEditMstr
+        modReportListings.MMRptClaimEditMstr()
     End Sub
 
     Public Sub MMRptClaimPrinting1() Implements INGEPMCShared.MMRptClaimPrinting
+        modReportListings.MMRptClaimPrinting()
     End Sub
 
     ''' <summary>
@@ -2099,12 +2322,15 @@ Public Class MITAREXShared
     ''' though this body changes none of them.
     ''' </summary>
     Public Sub MMRptClaimProdStatus1(ByRef sTmpTbl As String, ByRef sMode As String, ByRef bClaimInMemory As Boolean, Optional ByRef bAutoFlow As Boolean = False, Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing, Optional ByRef sButtonType As String = Nothing) Implements INGEPMCShared.MMRptClaimProdStatus
+        modReportListings.MMRptClaimProdStatus(sTmpTbl:=sTmpTbl, sMode:=sMode, bClaimInMemory:=bClaimInMemory, bAutoFlow:=bAutoFlow, oBBPReportSettings:=oBBPReportSettings, sButtonType:=sButtonType)
     End Sub
 
     Public Sub MMRptClaimRequests1() Implements INGEPMCShared.MMRptClaimRequests
+        modReportListings.MMRptClaimRequests()
     End Sub
 
     Public Sub MMRptClaimsMediaType1() Implements INGEPMCShared.MMRptClaimsMediaType
+        modReportListings.MMRptClaimsMediaType()
     End Sub
 
     ''' <summary>
@@ -2114,6 +2340,7 @@ Public Class MITAREXShared
     ''' </summary>
     Public Sub MMRptClaimStatus1(ByRef sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptClaimStatus
+        modReportListings.MMRptClaimStatus(sTitle, sTempTable, oBBPReportSettings)
     End Sub
 
     ''' <summary>
@@ -2121,9 +2348,11 @@ Public Class MITAREXShared
     ''' Implements clause, not the name, ties it to MMRptClaimStatus4050.
     ''' </summary>
     Public Sub MMRptClaimStatus40501(ByRef sTitle As String, ByRef sTempTable As String) Implements INGEPMCShared.MMRptClaimStatus4050
+        modReportListings.MMRptClaimStatus4050(sTitle:=sTitle, sTempTable:=sTempTable)
     End Sub
 
     Public Sub MMRptClassificationList1() Implements INGEPMCShared.MMRptClassificationList
+        modReportListings.MMRptClassificationList()
     End Sub
 
     ''' <summary>
@@ -2131,9 +2360,11 @@ Public Class MITAREXShared
     ''' caller's string, and nothing here checks that it is non-empty.
     ''' </summary>
     Public Sub MMRptCodeTables1(ByRef sTitle As String, ByRef sCodeTableName As String) Implements INGEPMCShared.MMRptCodeTables
+        modReportListings.MMRptCodeTables(sTitle, sCodeTableName)
     End Sub
 
     Public Sub MMRptCollectionList1() Implements INGEPMCShared.MMRptCollectionList
+        modReportListings.MMRptCollectionList()
     End Sub
 
     ''' <summary>
@@ -2141,12 +2372,15 @@ Public Class MITAREXShared
     ''' temporary rather than the caller's variable.
     ''' </summary>
     Public Sub MMRptCollectionReceivable1(ByRef bPrimPayer As Boolean, ByRef sReportName As String) Implements INGEPMCShared.MMRptCollectionReceivable
+        modReportListings.MMRptCollectionReceivable(bPrimPayer, sReportName)
     End Sub
 
     Public Sub MMRptContractExceptionDetails1(ByRef sLibraryID As String) Implements INGEPMCShared.MMRptContractExceptionDetails
+        modReportListings.MMRptContractExceptionDetails(sLibraryID)
     End Sub
 
     Public Sub MMRptContractExceptions1(ByRef sLibraryID As String) Implements INGEPMCShared.MMRptContractExceptions
+        modReportListings.MMRptContractExceptions(sLibraryID)
     End Sub
 
     ''' <summary>
@@ -2154,12 +2388,15 @@ Public Class MITAREXShared
     ''' be written back to it in any case.
     ''' </summary>
     Public Sub MMRptContractGlobalUpdList1(ByRef sTempTbl As String, ByRef bFacility As Boolean) Implements INGEPMCShared.MMRptContractGlobalUpdList
+        modReportListings.MMRptContractGlobalUpdList(sTempTbl, bFacility)
     End Sub
 
     Public Sub MMRptContractList1() Implements INGEPMCShared.MMRptContractList
+        modReportListings.MMRptContractList()
     End Sub
 
     Public Sub MMRptContractualAnalysis1() Implements INGEPMCShared.MMRptContractualAnalysis
+        modReportListings.MMRptContractualAnalysis()
     End Sub
 
     ''' <summary>
@@ -2167,12 +2404,15 @@ Public Class MITAREXShared
     ''' caller passes is accepted as is. MMRptICD9CMMst1 takes the same parameter the same way.
     ''' </summary>
     Public Sub MMRptCPT4Mst1(ByRef sSortByDesc As String) Implements INGEPMCShared.MMRptCPT4Mst
+        modReportListings.MMRptCPT4Mst(sSortByDesc)
     End Sub
 
     Public Sub MMRptDailyApptList1() Implements INGEPMCShared.MMRptDailyApptList
+        modReportListings.MMRptDailyApptList()
     End Sub
 
     Public Sub MMRptDailyBalance1() Implements INGEPMCShared.MMRptDailyBalance
+        modReportListings.MMRptDailyBalance()
     End Sub
 
     ''' <summary>
@@ -2180,6 +2420,7 @@ Public Class MITAREXShared
     ''' marshalled back after the call.
     ''' </summary>
     Public Sub MMRptDataIntegrity1(ByRef sTitle As String) Implements INGEPMCShared.MMRptDataIntegrity
+        modReportListings.MMRptDataIntegrity(sTitle)
     End Sub
 
     ''' <summary>
@@ -2187,21 +2428,25 @@ Public Class MITAREXShared
     ''' must always pass it. MMRptDefaultUserPrefsScheduling1 follows the same rule.
     ''' </summary>
     Public Sub MMRptDefaultUserPrefsGeneral1(ByRef sMode As String) Implements INGEPMCShared.MMRptDefaultUserPrefsGeneral
+        modReportListings.MMRptDefaultUserPrefsGeneral(sMode)
     End Sub
 
     ''' <summary>
     ''' sMode is required and ByRef, the same as in MMRptDefaultUserPrefsGeneral1.
     ''' </summary>
     Public Sub MMRptDefaultUserPrefsScheduling1(ByRef sMode As String) Implements INGEPMCShared.MMRptDefaultUserPrefsScheduling
+        modReportListings.MMRptDefaultUserPrefsScheduling(sMode)
     End Sub
 
     Public Sub MMRptDiagnosis1() Implements INGEPMCShared.MMRptDiagnosis
+        modReportListings.MMRptDiagnosis(sOption:=Nothing)
     End Sub
 
     Public Sub MMRptDiagSeverityMst1() Implements INGEPMCShared.MMRptDiagSeverityMst
     End Sub
 
     Public Sub MMRptDiagStatusMst1() Implements INGEPMCShared.MMRptDiagStatusMst
+        modReportListings.MMRptDiagStatusMst()
     End Sub
 
     ''' <summary>
@@ -2209,33 +2454,42 @@ Public Class MITAREXShared
     ''' takes a filter argument.
     ''' </summary>
     Public Sub MMRptDMEMstr1() Implements INGEPMCShared.MMRptDMEMstr
+        modReportListings.MMRptDMEMstr()
     End Sub
 
     Public Sub MMRptDMEMstrPractice1() Implements INGEPMCShared.MMRptDMEMstrPractice
+        modReportListings.MMRptDMEMstrPractice()
     End Sub
 
     Public Sub MMRptDMEMstrPayer1() Implements INGEPMCShared.MMRptDMEMstrPayer
+        modReportListings.MMRptDMEMstrPayer()
     End Sub
 
     Public Sub MMRptDMEMstrPayerPractice1() Implements INGEPMCShared.MMRptDMEMstrPayerPractice
     End Sub
 
     Public Sub MMRptDocumentFields1() Implements INGEPMCShared.MMRptDocumentFields
+        modReportListings.MMRptDocumentFields()
     End Sub
 
     Public Sub MMRptDocumentTypes1() Implements INGEPMCShared.MMRptDocumentTypes
+        modReportListings.MMRptDocumentTypes()
     End Sub
 
     Public Sub MMRptDocuscanSummary1() Implements INGEPMCShared.MMRptDocuscanSummary
+        modReportListings.MMRptDocuscanSummary()
     End Sub
 
     Public Sub MMRptDowntime1() Implements INGEPMCShared.MMRptDowntime
+        modReportListings.MMRptDowntime()
     End Sub
 
     Public Sub MMRptDunningMsgMst1() Implements INGEPMCShared.MMRptDunningMsgMst
+        modReportListings.MMRptDunningMsgMst()
     End Sub
 
     Public Sub MMRptDupHINs1() Implements INGEPMCShared.MMRptDupHINs
+        modReportListings.MMRptDupHINs()
     End Sub
 
     ''' <summary>
@@ -2243,12 +2497,15 @@ Public Class MITAREXShared
     ''' strings and no report settings.
     ''' </summary>
     Public Sub MMRptElectAcknowledgementAcceptance1(ByRef sTitle As String, ByRef sTempTableName As String) Implements INGEPMCShared.MMRptElectAcknowledgementAcceptance
+        modReportListings.MMRptElectAcknowledgementAcceptance(sTitle:=sTitle, sTempTableName:=sTempTableName)
     End Sub
 
     Public Sub MMRptElectAcknowledgementList1(ByRef sTitle As String, ByRef sTempTableName As String) Implements INGEPMCShared.MMRptElectAcknowledgementList
+        modReportListings.MMRptElectAcknowledgementList(sTitle:=sTitle, sTempTableName:=sTempTableName)
     End Sub
 
     Public Sub MMRptElectAcknowledgement5010List1(ByRef sTitle As String, ByRef sTempTableName As String) Implements INGEPMCShared.MMRptElectAcknowledgement5010List
+        modReportListings.MMRptElectAcknowledgement5010List(sTitle:=sTitle, sTempTableName:=sTempTableName)
     End Sub
 
     ''' <summary>
@@ -2257,6 +2514,7 @@ Public Class MITAREXShared
     ''' </summary>
     Public Sub MMRptElectRemitList1(ByRef sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptElectRemitList
+        modReportListings.MMRptElectRemitList(sTitle, sTempTable, oBBPReportSettings)
     End Sub
 
     ''' <summary>
@@ -2264,6 +2522,7 @@ Public Class MITAREXShared
     ''' strings are required.
     ''' </summary>
     Public Sub MMRptElectRemitPatPay1(ByRef sTitle As String, ByRef sTempTable As String) Implements INGEPMCShared.MMRptElectRemitPatPay
+        modReportListings.MMRptElectRemitPatPay(sTitle, sTempTable)
     End Sub
 
     ''' <summary>
@@ -2273,9 +2532,11 @@ Public Class MITAREXShared
     ''' </summary>
     Public Sub MMRptElectronicSend1(ByVal sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptElectronicSend
+        modReportListings.MMRptElectronicSend(sTitle, sTempTable, oBBPReportSettings)
     End Sub
 
     Public Sub MMRptEligibilityProfile1() Implements INGEPMCShared.MMRptEligibilityProfile
+        modReportListings.MMRptEligibilityProfile()
     End Sub
 
     ''' <summary>
@@ -2284,28 +2545,35 @@ Public Class MITAREXShared
     ''' </summary>
     Public Sub MMRptEligibilityResponse1(ByRef sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptEligibilityResponse
+        modReportListings.MMRptEligibilityResponse(sTitle, sTempTable, oBBPReportSettings)
     End Sub
 
     Public Sub MMRptEligibilitySubmit1(ByRef sTitle As String, ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptEligibilitySubmit
+        modReportListings.MMRptEligibilitySubmit(sTitle, sTempTable, oBBPReportSettings)
     End Sub
 
     Public Sub MMRptEligReferral1() Implements INGEPMCShared.MMRptEligReferral
+        modReportListings.MMRptEligReferral()
     End Sub
 
     ''' <summary>
     ''' This takes only the temp table name, with no report settings parameter.
     ''' </summary>
     Public Sub MMRptEligRefProcess1(ByRef sTempTable As String) Implements INGEPMCShared.MMRptEligRefProcess
+        modReportListings.MMRptEligRefProcess(sTempTable)
     End Sub
 
     Public Sub MMRptEmployer1() Implements INGEPMCShared.MMRptEmployer
+        modReportListings.MMRptEmployer()
     End Sub
 
     Public Sub MMRptEMRManualChargeProcessingHistory1() Implements INGEPMCShared.MMRptEMRManualChargeProcessingHistory
+        modReportListings.MMRptEMRManualChargeProcessingHistory()
     End Sub
 
     Public Sub MMRptEMRManualChargeProcessingPending1() Implements INGEPMCShared.MMRptEMRManualChargeProcessingPending
+        modReportListings.MMRptEMRManualChargeProcessingPending()
     End Sub
 
     ''' <summary>
@@ -2314,6 +2582,7 @@ Public Class MITAREXShared
     ''' method runs.
     ''' </summary>
     Public Sub MMRptEncounterRates1(ByRef yDateRange As Byte) Implements INGEPMCShared.MMRptEncounterRates
+        modReportListings.MMRptEncounterRates(yDateRange)
     End Sub
 
     ''' <summary>
@@ -2322,18 +2591,23 @@ Public Class MITAREXShared
     ''' </summary>
     Public Sub MMRptEncounters1(ByRef sTitle As String, ByRef sStatus As String, _
         ByRef yDateRange As Byte) Implements INGEPMCShared.MMRptEncounters
+        modReportListings.MMRptEncounters(sTitle, sStatus, yDateRange)
     End Sub
 
     Public Sub MMRptEncRateBilling1() Implements INGEPMCShared.MMRptEncRateBilling
+        modReportListings.MMRptEncRateBilling()
     End Sub
 
     Public Sub MMRptEnterprise1() Implements INGEPMCShared.MMRptEnterprise
+        modReportListings.MMRptEnterprise()
     End Sub
 
     Public Sub MMRptEventChainList1() Implements INGEPMCShared.MMRptEventChainList
+        modReportListings.MMRptEventChainList()
     End Sub
 
     Public Sub MMRptEventList1() Implements INGEPMCShared.MMRptEventList
+        modReportListings.MMRptEventList()
     End Sub
 
     ''' <summary>
@@ -2342,15 +2616,19 @@ Public Class MITAREXShared
     ''' </summary>
     Public Sub MMRptException1(ByRef sTempTableName As String, _
         Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptException
+        modReportListings.MMRptException(sTempTableName, oBBPReportSettings)
     End Sub
 
     Public Sub MMRptExtManualChargeProcessingHistory1() Implements INGEPMCShared.MMRptExtManualChargeProcessingHistory
+        modReportListings.MMRptExtManualChargeProcessingHistory()
     End Sub
 
     Public Sub MMRptExtManualChargeProcessingPending1() Implements INGEPMCShared.MMRptExtManualChargeProcessingPending
+        modReportListings.MMRptExtManualChargeProcessingPending()
     End Sub
 
     Public Sub MMRptFormat1() Implements INGEPMCShared.MMRptFormat
+        modReportListings.MMRptFormat()
     End Sub
 
     ''' <summary>
@@ -2364,15 +2642,19 @@ Public Class MITAREXShared
     Public Sub MMRptGeneralStatements1(Optional ByRef sMode As String = "", _
                           Optional ByRef sSource2ID As String = Nothing, _
                           Optional ByRef sSource3ID As String = Nothing) Implements INGEPMCShared.MMRptGeneralStatements
+        modReportListings.MMRptGeneralStatements(sMode, sSource2ID, sSource3ID)
     End Sub
 
     Public Sub MMRptGroup1() Implements INGEPMCShared.MMRptGroup
+        modReportListings.MMRptGroup()
     End Sub
 
     Public Sub MMRptGroupList1() Implements INGEPMCShared.MMRptGroupList
+        modReportListings.MMRptGroupList()
     End Sub
 
     Public Sub MMRptHotKeys1() Implements INGEPMCShared.MMRptHotKeys
+        modReportListings.MMRptHotKeys()
     End Sub
 
     ''' <summary>
@@ -2380,9 +2662,11 @@ Public Class MITAREXShared
     ''' Boolean means changing INGEPMCShared as well.
     ''' </summary>
     Public Sub MMRptICD9CMMst1(ByRef sSortByDesc As String) Implements INGEPMCShared.MMRptICD9CMMst
+        modReportListings.MMRptICD9CMMst(sSortByDesc)
     End Sub
 
     Public Sub MMRptICDCategoryMst1() Implements INGEPMCShared.MMRptICDCategoryMst
+        modReportListings.MMRptICDCategoryMst()
     End Sub
 
     ''' <summary>
@@ -2390,15 +2674,19 @@ Public Class MITAREXShared
     ''' optional source parameters.
     ''' </summary>
     Public Sub MMRptICSBatchStatusReport1() Implements INGEPMCShared.MMRptICSBatchStatusReport
+        modReportListings.MMRptICSBatchStatusReport()
     End Sub
 
     Public Sub MMRptICSProductivityFiled1() Implements INGEPMCShared.MMRptICSProductivityFiled
+        modReportListings.MMRptICSProductivityFiled()
     End Sub
 
     Public Sub MMRptICSProductivityScanned1() Implements INGEPMCShared.MMRptICSProductivityScanned
+        modReportListings.MMRptICSProductivityScanned()
     End Sub
 
     Public Sub MMRptICSProviderSigReport1() Implements INGEPMCShared.MMRptICSProviderSigReport
+        modReportListings.MMRptICSProviderSigReport()
     End Sub
 
     ''' <summary>
@@ -2408,55 +2696,71 @@ Public Class MITAREXShared
     Public Sub MMRptICSSigEvents1(Optional ByRef sMode As String = "", _
                                   Optional ByRef sSource2ID As String = Nothing, _
                                   Optional ByRef sSource3ID As String = Nothing) Implements INGEPMCShared.MMRptICSSigEvents
+        modReportListings.MMRptICSSigEvents(sMode, sSource2ID, sSource3ID)
     End Sub
 
     Public Sub MMRptICSUnfiledDocumentsReport1() Implements INGEPMCShared.MMRptICSUnfiledDocumentsReport
+        modReportListings.MMRptICSUnfiledDocumentsReport()
     End Sub
 
     Public Sub MMRptInsuranceAgingAnalysis1() Implements INGEPMCShared.MMRptInsuranceAgingAnalysis
+        modReportListings.MMRptInsuranceAgingAnalysis()
     End Sub
 
     Public Sub MMRptInsuranceDetail1() Implements INGEPMCShared.MMRptInsuranceDetail
+        modReportListings.MMRptInsuranceDetail()
     End Sub
 
     Public Sub MMRptInsuranceSummary1() Implements INGEPMCShared.MMRptInsuranceSummary
+        modReportListings.MMRptInsuranceSummary()
     End Sub
 
     Public Sub MMRptKeptAppointments1() Implements INGEPMCShared.MMRptKeptAppointments
+        modReportListings.MMRptKeptAppointments()
     End Sub
 
     Public Sub MMRptLabComponentMst1() Implements INGEPMCShared.MMRptLabComponentMst
+        modReportListings.MMRptLabComponentMst()
     End Sub
 
     Public Sub MMRptLabResultNotifyMst1() Implements INGEPMCShared.MMRptLabResultNotifyMst
+        modReportListings.MMRptLabResultNotifyMst()
     End Sub
 
     Public Sub MMRptLabResultSequenceMst1() Implements INGEPMCShared.MMRptLabResultSequenceMst
+        modReportListings.MMRptLabResultSequenceMst()
     End Sub
 
     Public Sub MMRptLabTestGroupMst1() Implements INGEPMCShared.MMRptLabTestGroupMst
+        modReportListings.MMRptLabTestGroupMst()
     End Sub
 
     Public Sub MMRptLabTestMst1() Implements INGEPMCShared.MMRptLabTestMst
+        modReportListings.MMRptLabTestMst()
     End Sub
 
     Public Sub MMRptLBCPTRVU1() Implements INGEPMCShared.MMRptLBCPTRVU
+        modReportListings.MMRptLBCPTRVU()
     End Sub
 
     Public Sub MMRptLBGPCI1() Implements INGEPMCShared.MMRptLBGPCI
+        modReportListings.MMRptLBGPCI()
     End Sub
 
     Public Sub MMRptLocation1() Implements INGEPMCShared.MMRptLocation
+        modReportListings.MMRptLocation()
     End Sub
 
     ''' <summary>
-    ''' The interface member is MMRptManagedCare. Its public counterpart has a separate empty body,
-    ''' so the two do not share code.
+    ''' The interface member is MMRptManagedCare. It and its public counterpart each hand on to the
+    ''' listing of that name.
     ''' </summary>
     Public Sub MMRptManagedCare1() Implements INGEPMCShared.MMRptManagedCare
+        modReportListings.MMRptManagedCare()
     End Sub
 
     Public Sub MMRptMarketPlans1() Implements INGEPMCShared.MMRptMarketPlans
+        modReportListings.MMRptMarketPlans()
     End Sub
 
     ''' <summary>
@@ -2464,30 +2768,38 @@ Public Class MITAREXShared
     ''' for an empty or Nothing value.
     ''' </summary>
     Public Sub MMRptMasterLists1(ByRef sTitle As String, ByRef sMasterListName As String) Implements INGEPMCShared.MMRptMasterLists
+        modReportListings.MMRptMasterLists(sTitle, sMasterListName)
     End Sub
 
     Public Sub MMRptMedicationDiagMst1() Implements INGEPMCShared.MMRptMedicationDiagMst
+        modReportListings.MMRptMedicationDiagMst()
     End Sub
 
     Public Sub MMRptMedicationMst1() Implements INGEPMCShared.MMRptMedicationMst
     End Sub
 
     Public Sub MMRptMedicationPayerMst1() Implements INGEPMCShared.MMRptMedicationPayerMst
+        modReportListings.MMRptMedicationPayerMst()
     End Sub
 
     Public Sub MMRptMedicationProviderMst1() Implements INGEPMCShared.MMRptMedicationProviderMst
+        modReportListings.MMRptMedicationProviderMst()
     End Sub
 
     Public Sub MMRptModifier1() Implements INGEPMCShared.MMRptModifier
+        modReportListings.MMRptModifier()
     End Sub
 
     Public Sub MMRptModifierCat1() Implements INGEPMCShared.MMRptModifierCat
+        modReportListings.MMRptModifierCat()
     End Sub
 
     Public Sub MMRptModifierSrv1() Implements INGEPMCShared.MMRptModifierSrv
+        modReportListings.MMRptModifierSrv()
     End Sub
 
     Public Sub MMRptMonthlyDeposit1() Implements INGEPMCShared.MMRptMonthlyDeposit
+        modReportListings.MMRptMonthlyDeposit()
     End Sub
 
     ''' <summary>
@@ -2495,54 +2807,69 @@ Public Class MITAREXShared
     ''' can set the month.
     ''' </summary>
     Public Sub MMRptMonthlySIMAmountTransactions1() Implements INGEPMCShared.MMRptMonthlySIMAmountTransactions
+        modReportListings.MMRptMonthlySIMAmountTransactions(sValue:=Nothing)
     End Sub
 
     Public Sub MMRptMonthlySIMTransactionsSource1() Implements INGEPMCShared.MMRptMonthlySIMTransactionsSource
+        modReportListings.MMRptMonthlySIMTransactionsSource()
     End Sub
 
     Public Sub MMRptMonthlyTransDetail1() Implements INGEPMCShared.MMRptMonthlyTransDetail
+        modReportListings.MMRptMonthlyTransDetail()
     End Sub
 
     Public Sub MMRptMonthlyTransDetailPrimaryPayer1() Implements INGEPMCShared.MMRptMonthlyTransDetailPrimaryPayer
+        modReportListings.MMRptMonthlyTransDetailPrimaryPayer()
     End Sub
 
     Public Sub MMRptMonthlyTransSummary1() Implements INGEPMCShared.MMRptMonthlyTransSummary
+        modReportListings.MMRptMonthlyTransSummary()
     End Sub
 
     Public Sub MMRptMonthlyTransSummaryPrimaryPayer1() Implements INGEPMCShared.MMRptMonthlyTransSummaryPrimaryPayer
+        modReportListings.MMRptMonthlyTransSummaryPrimaryPayer()
     End Sub
 
     ''' <summary>
     ''' sTmpTbl is required and ByRef. The table name passes through untouched.
     ''' </summary>
     Public Sub MMRptOutsource1(ByRef sTmpTbl As String) Implements INGEPMCShared.MMRptOutsource
+        modReportListings.MMRptOutsource(sTmpTbl)
     End Sub
 
     ''' <summary>
     ''' Omitting sValue passes "", which the "=" operator cannot tell apart from Nothing.
     ''' </summary>
     Public Sub MMRptPatientChartDemo1(Optional ByRef sValue As String = "") Implements INGEPMCShared.MMRptPatientChartDemo
+        modReportListings.MMRptPatientChartDemo(sValue)
     End Sub
 
     Public Sub MMRptPatientInsurance1() Implements INGEPMCShared.MMRptPatientInsurance
+        modReportListings.MMRptPatientInsurance()
     End Sub
 
     Public Sub MMRptPatientRecall1() Implements INGEPMCShared.MMRptPatientRecall
+        modReportListings.MMRptPatientRecall()
     End Sub
 
     Public Sub MMRptPatientStatus1() Implements INGEPMCShared.MMRptPatientStatus
+        modReportListings.MMRptPatientStatus()
     End Sub
 
     Public Sub MMRptPayerList1() Implements INGEPMCShared.MMRptPayerList
+        modReportListings.MMRptPayerList()
     End Sub
 
     Public Sub MMRptPayerMstrSecRefs1() Implements INGEPMCShared.MMRptPayerMstrSecRefs
+        modReportListings.MMRptPayerMstrSecRefs()
     End Sub
 
     Public Sub MMRptPayerPracSecRefs1() Implements INGEPMCShared.MMRptPayerPracSecRefs
+        modReportListings.MMRptPayerPracSecRefs()
     End Sub
 
     Public Sub MMRptPayerWithContractInfo1() Implements INGEPMCShared.MMRptPayerWithContractInfo
+        modReportListings.MMRptPayerWithContractInfo()
     End Sub
 
     ''' <summary>
@@ -2550,15 +2877,19 @@ Public Class MITAREXShared
     ''' interface member, not a parameter.
     ''' </summary>
     Public Sub MMRptPayments1() Implements INGEPMCShared.MMRptPayments
+        modReportListings.MMRptPayments()
     End Sub
 
     Public Sub MMRptPaymentsPrimaryPayer1() Implements INGEPMCShared.MMRptPaymentsPrimaryPayer
+        modReportListings.MMRptPaymentsPrimaryPayer()
     End Sub
 
     Public Sub MMRptPaymentsWithLnItmRsnCd1() Implements INGEPMCShared.MMRptPaymentsWithLnItmRsnCd
+        modReportListings.MMRptPaymentsWithLnItmRsnCd()
     End Sub
 
     Public Sub MMRptPaymentsWithTransRsnCd1() Implements INGEPMCShared.MMRptPaymentsWithTransRsnCd
+        modReportListings.MMRptPaymentsWithTransRsnCd()
     End Sub
 
     ''' <summary>
@@ -2568,18 +2899,23 @@ Public Class MITAREXShared
     Public Sub MMRptPersonEmployers1(Optional ByRef sMode As String = "", _
                            Optional ByRef sSource2ID As String = Nothing, _
                            Optional ByRef sSource3ID As String = Nothing) Implements INGEPMCShared.MMRptPersonEmployers
+        modReportListings.MMRptPersonEmployers(sMode, sSource2ID, sSource3ID)
     End Sub
 
     Public Sub MMRptPersonPayerList1() Implements INGEPMCShared.MMRptPersonPayerList
+        modReportListings.MMRptPersonPayerList()
     End Sub
 
     Public Sub MMRptPharmacyMst1() Implements INGEPMCShared.MMRptPharmacyMst
+        modReportListings.MMRptPharmacyMst()
     End Sub
 
     Public Sub MMRptPlaceOfService1() Implements INGEPMCShared.MMRptPlaceOfService
+        modReportListings.MMRptPlaceOfService()
     End Sub
 
     Public Sub MMRptPracticeList1() Implements INGEPMCShared.MMRptPracticeList
+        modReportListings.MMRptPracticeList()
     End Sub
 
     ''' <summary>
@@ -2587,30 +2923,38 @@ Public Class MITAREXShared
     ''' caller supplies. Both parameters are ByRef and come back unchanged.
     ''' </summary>
     Public Sub MMRptPreList1(ByRef sEffDate As String, ByRef sAgency As String) Implements INGEPMCShared.MMRptPreList
+        modReportListings.MMRptPreList(sEffDate:=sEffDate, sAgency:=sAgency)
     End Sub
 
     Public Sub MMRptProviderGroupList1() Implements INGEPMCShared.MMRptProviderGroupList
+        modReportListings.MMRptProviderGroupList()
     End Sub
 
     Public Sub MMRptProviderList1() Implements INGEPMCShared.MMRptProviderList
     End Sub
 
     Public Sub MMRptProviderProdRVU1() Implements INGEPMCShared.MMRptProviderProdRVU
+        modReportListings.MMRptProviderProdRVU()
     End Sub
 
     Public Sub MMRptProviderUpinList1() Implements INGEPMCShared.MMRptProviderUpinList
+        modReportListings.MMRptProviderUpinList()
     End Sub
 
     Public Sub MMRptProvLicense1() Implements INGEPMCShared.MMRptProvLicense
+        modReportListings.MMRptProvLicense()
     End Sub
 
     Public Sub MMRptQuickIndex1() Implements INGEPMCShared.MMRptQuickIndex
+        modReportListings.MMRptQuickIndex()
     End Sub
 
     Public Sub MMRptReasonCode1() Implements INGEPMCShared.MMRptReasonCode
+        modReportListings.MMRptReasonCode()
     End Sub
 
     Public Sub MMRptRecallPlanMstr1() Implements INGEPMCShared.MMRptRecallPlanMstr
+        modReportListings.MMRptRecallPlanMstr()
     End Sub
 
     ''' <summary>
@@ -2618,45 +2962,59 @@ Public Class MITAREXShared
     ''' payments.
     ''' </summary>
     Public Sub MMRptRefunds1() Implements INGEPMCShared.MMRptRefunds
+        modReportListings.MMRptRefunds()
     End Sub
 
     Public Sub MMRptRefundsPrimaryPayer1() Implements INGEPMCShared.MMRptRefundsPrimaryPayer
+        modReportListings.MMRptRefundsPrimaryPayer()
     End Sub
 
     Public Sub MMRptRefundsWithLnItmRsnCd1() Implements INGEPMCShared.MMRptRefundsWithLnItmRsnCd
+        modReportListings.MMRptRefundsWithLnItmRsnCd()
     End Sub
 
     Public Sub MMRptRefundsWithTransRsnCd1() Implements INGEPMCShared.MMRptRefundsWithTransRsnCd
+        modReportListings.MMRptRefundsWithTransRsnCd()
     End Sub
 
     Public Sub MMRptRemittanceProfile1() Implements INGEPMCShared.MMRptRemittanceProfile
+        modReportListings.MMRptRemittanceProfile()
     End Sub
 
     Public Sub MMRptRemoteConnections1() Implements INGEPMCShared.MMRptRemoteConnections
+        modReportListings.MMRptRemoteConnections()
     End Sub
 
     Public Sub MMRptRemoteScanning1() Implements INGEPMCShared.MMRptRemoteScanning
+        modReportListings.MMRptRemoteScanning()
     End Sub
 
     Public Sub MMRptReportType1() Implements INGEPMCShared.MMRptReportType
+        modReportListings.MMRptReportType()
     End Sub
 
     Public Sub MMRptResourceList1() Implements INGEPMCShared.MMRptResourceList
+        modReportListings.MMRptResourceList()
     End Sub
 
     Public Sub MMRptRevenueCodes1() Implements INGEPMCShared.MMRptRevenueCodes
+        modReportListings.MMRptRevenueCodes()
     End Sub
 
     Public Sub MMRptRoleListing1() Implements INGEPMCShared.MMRptRoleListing
+        modReportListings.MMRptRoleListing()
     End Sub
 
     Public Sub MMRptRXUnits1() Implements INGEPMCShared.MMRptRXUnits
+        modReportListings.MMRptRXUnits()
     End Sub
 
     Public Sub MMRptScanTemplates1() Implements INGEPMCShared.MMRptScanTemplates
+        modReportListings.MMRptScanTemplates()
     End Sub
 
     Public Sub MMRptSIG1() Implements INGEPMCShared.MMRptSIG
+        modReportListings.MMRptSIG()
     End Sub
 
     ''' <summary>
@@ -2666,18 +3024,22 @@ Public Class MITAREXShared
     Public Sub MMRptSigEvents1(Optional ByRef sMode As String = "", _
                               Optional ByRef sSource2ID As String = Nothing, _
                               Optional ByRef sSource3ID As String = Nothing) Implements INGEPMCShared.MMRptSigEvents
+        modReportListings.MMRptSigEvents(sMode, sSource2ID, sSource3ID)
     End Sub
 
     Public Sub MMRptSIMExceptionDetails1(ByRef sLibraryID As String) Implements INGEPMCShared.MMRptSIMExceptionDetails
+        modReportListings.MMRptSIMExceptionDetails(sLibraryID)
     End Sub
 
     Public Sub MMRptSIMExceptions1(ByRef sLibraryID As String) Implements INGEPMCShared.MMRptSIMExceptions
+        modReportListings.MMRptSIMExceptions(sLibraryID)
     End Sub
 
     ''' <summary>
     ''' The signature is the same as MMRptSIMRVUUpdList1, a single required ByRef table name.
     ''' </summary>
     Public Sub MMRptSIMGlobalUpdateList1(ByRef sTempTbl As String) Implements INGEPMCShared.MMRptSIMGlobalUpdateList
+        modReportListings.MMRptSIMGlobalUpdateList(sTempTbl)
     End Sub
 
     ''' <summary>
@@ -2685,24 +3047,31 @@ Public Class MITAREXShared
     ''' identifier.
     ''' </summary>
     Public Sub MMRptSIMGroups1(ByRef sLibraryID As String) Implements INGEPMCShared.MMRptSIMGroups
+        modReportListings.MMRptSIMGroups(sLibraryID)
     End Sub
 
     Public Sub MMRptSimList1() Implements INGEPMCShared.MMRptSimList
+        modReportListings.MMRptSimList()
     End Sub
 
     Public Sub MMRptSIMPayer1() Implements INGEPMCShared.MMRptSIMPayer
+        modReportListings.MMRptSIMPayer()
     End Sub
 
     Public Sub MMRptSIMRVUUpdList1(ByRef sTempTbl As String) Implements INGEPMCShared.MMRptSIMRVUUpdList
+        modReportListings.MMRptSIMRVUUpdList(sTempTbl:=sTempTbl, sRVULabels:=Nothing)
     End Sub
 
     Public Sub MMRptSlidingFeeMstr1() Implements INGEPMCShared.MMRptSlidingFeeMstr
+        modReportListings.MMRptSlidingFeeMstr()
     End Sub
 
     Public Sub MMRptSpecialtyMstr1() Implements INGEPMCShared.MMRptSpecialtyMstr
+        modReportListings.MMRptSpecialtyMstr()
     End Sub
 
     Public Sub MMRptStatAnalysisAppt1() Implements INGEPMCShared.MMRptStatAnalysisAppt
+        modReportListings.MMRptStatAnalysisAppt()
     End Sub
 
     ''' <summary>
@@ -2716,15 +3085,19 @@ Public Class MITAREXShared
     ByRef sLateFeePercVal As String, _
     ByRef sTempTableName As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptStatementLateFee
+        modReportListings.MMRptStatementLateFee(sPrint, sLateFeePercInd, sAmt, sLateFeePercVal, sTempTableName, oBBPReportSettings)
     End Sub
 
     Public Sub MMRptStatementLibrary1() Implements INGEPMCShared.MMRptStatementLibrary
+        modReportListings.MMRptStatementLibrary()
     End Sub
 
     Public Sub MMRptStatementMessages1() Implements INGEPMCShared.MMRptStatementMessages
+        modReportListings.MMRptStatementMessages()
     End Sub
 
     Public Sub MMRptStatementParameterMappings1() Implements INGEPMCShared.MMRptStatementParameterMappings
+        modReportListings.MMRptStatementParameterMappings()
     End Sub
 
     ''' <summary>
@@ -2738,48 +3111,62 @@ Public Class MITAREXShared
     ByRef sDatesUpdated As String, _
     ByRef sTempTable As String, _
     Optional ByRef oBBPReportSettings As NGCBBPReportSettings = Nothing) Implements INGEPMCShared.MMRptStatementRun
+        modReportListings.MMRptStatementRun(sBreak, sPrint, sCredit, sDatesUpdated, sTempTable, oBBPReportSettings)
     End Sub
 
     Public Sub MMRptStorageLocations1() Implements INGEPMCShared.MMRptStorageLocations
+        modReportListings.MMRptStorageLocations()
     End Sub
 
     Public Sub MMRptSubmitterProfile1() Implements INGEPMCShared.MMRptSubmitterProfile
+        modReportListings.MMRptSubmitterProfile()
     End Sub
 
     Public Sub MMRptTaskAnalysis1() Implements INGEPMCShared.MMRptTaskAnalysis
+        modReportListings.MMRptTaskAnalysis()
     End Sub
 
     Public Sub MMRptTasks1() Implements INGEPMCShared.MMRptTasks
+        modReportListings.MMRptTasks(sValue:=Nothing)
     End Sub
 
     Public Sub MMRptTaskTypeMst1() Implements INGEPMCShared.MMRptTaskTypeMst
+        modReportListings.MMRptTaskTypeMst()
     End Sub
 
     Public Sub MMRptTaskWorkgroups1() Implements INGEPMCShared.MMRptTaskWorkgroups
+        modReportListings.MMRptTaskWorkgroups()
     End Sub
 
     Public Sub MMRptTaxonomyMst1() Implements INGEPMCShared.MMRptTaxonomyMst
+        modReportListings.MMRptTaxonomyMst()
     End Sub
 
     ''' <summary>
     ''' sTransTmpTbl is required and ByRef, following the same rule as MMRptOutsource1.
     ''' </summary>
     Public Sub MMRptTransactionOverride1(ByRef sTransTmpTbl As String) Implements INGEPMCShared.MMRptTransactionOverride
+        modReportListings.MMRptTransactionOverride(sTransTmpTbl)
     End Sub
 
     Public Sub MMRptTransCodes1() Implements INGEPMCShared.MMRptTransCodes
+        modReportListings.MMRptTransCodes()
     End Sub
 
     Public Sub MMRptTransValidate1() Implements INGEPMCShared.MMRptTransValidate
+        modReportListings.MMRptTransValidate()
     End Sub
 
     Public Sub MMRptTypeOfService1() Implements INGEPMCShared.MMRptTypeOfService
+        modReportListings.MMRptTypeOfService()
     End Sub
 
     Public Sub MMRptUB92PayerLocationInfo1() Implements INGEPMCShared.MMRptUB92PayerLocationInfo
+        modReportListings.MMRptUB92PayerLocationInfo()
     End Sub
 
     Public Sub MMRptUnappliedTrans1() Implements INGEPMCShared.MMRptUnappliedTrans
+        modReportListings.MMRptUnappliedTrans()
     End Sub
 
     ''' <summary>
@@ -2787,15 +3174,19 @@ Public Class MITAREXShared
     ''' that wants the other variant has to pass False explicitly.
     ''' </summary>
     Public Sub MMRptUserImageDesc1(Optional ByRef bEMRReport As Boolean = True) Implements INGEPMCShared.MMRptUserImageDesc
+        modReportListings.MMRptUserImageDesc(bEMRReport)
     End Sub
 
     Public Sub MMRptUserList1() Implements INGEPMCShared.MMRptUserList
+        modReportListings.MMRptUserList()
     End Sub
 
     Public Sub MMRptViewCategory1() Implements INGEPMCShared.MMRptViewCategory
+        modReportListings.MMRptViewCategory()
     End Sub
 
     Public Sub MMRptWaitListMstr1() Implements INGEPMCShared.MMRptWaitListMstr
+        modReportListings.MMRptWaitListMstr()
     End Sub
 
     ''' <summary>
@@ -2803,9 +3194,11 @@ Public Class MITAREXShared
     ''' are not interchangeable.
     ''' </summary>
     Public Sub MMRptWaitListSys1(ByRef sTempTable As String) Implements INGEPMCShared.MMRptWaitListSys
+        modReportListings.MMRptWaitListSys(sTempTable)
     End Sub
 
     Public Sub MMRptWorkGroups1() Implements INGEPMCShared.MMRptWorkGroups
+        modReportListings.MMRptWorkGroups()
     End Sub
 
     ''' <summary>
@@ -2813,6 +3206,7 @@ Public Class MITAREXShared
     ''' needs a matching method in this region, or the class will not compile.
     ''' </summary>
     Public Sub MMRptZip1() Implements INGEPMCShared.MMRptZip
+        modReportListings.MMRptZip()
     End Sub
 
     ''' <summary>
