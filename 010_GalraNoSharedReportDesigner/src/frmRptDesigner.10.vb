@@ -351,8 +351,9 @@ Partial Public Class frmRptDesigner
         Next iNolCol
 
         oCell = New MITAREXExcelCell
-        ' After a completed For iRow loop, iRow is iRows + 1, so this targets row iRows + 3.
-        moCells.SetLocation(iRow + 2, 1)
+        ' After a completed For iRow loop, iRow is iRows + 1, so this targets the Excel row of the spread's last
+        ' row (spread row r sits at r + iHdr), the empty row under the report's rows.
+        moCells.SetLocation(iRow - 1 + iHdr, 1)
         ' In these two modes the filter text is written whenever a filter object exists, even if
         ' it is empty. Elsewhere it is written only when ReportFiltersUsed is non-empty. A cell is
         ' added either way, possibly with no value.
