@@ -291,6 +291,7 @@ Friend Enum eRptColumnAlias As Short
     ENTERPRISE = 1194    ' as the part's reports that write numbers give the same column
     PRACTICEGROUP = 629    ' as the part's reports that write numbers give the same column
     INACTIVE_USER_IND = 4566
+    PRACTICE = 1    ' as the group listing (modGroupList) gives its practice name column
     PRACTICEID = 4567
     ORDER = 4568
     ITEM_TYPE = 4569

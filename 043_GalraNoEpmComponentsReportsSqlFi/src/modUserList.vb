@@ -140,6 +140,7 @@ Module modUserList
         With gacColumns(5)
             .ColumnName = "Practice" : .ColumnWidth = 160
             .FilterColumn = "practice_name" : .SortOrder = 3
+            .ColumnAlias = eRptColumnAlias.PRACTICE
         End With
         With gacColumns(6)
             .ColumnName = "Group" : .ColumnWidth = 93

@@ -1,0 +1,276 @@
+-- Reports (issue 46): the tables and columns that the report statements read and the files before this one lack,
+-- in their plainest form.
+
+-- 219's event listing (modEvent): an event's short name, duration, details and successor, its locations, its default
+-- resources, its service items and their groups.
+ALTER TABLE events ADD COLUMN IF NOT EXISTS event_short varchar(3);
+ALTER TABLE events ADD COLUMN IF NOT EXISTS duration int;
+ALTER TABLE events ADD COLUMN IF NOT EXISTS details varchar(255);
+ALTER TABLE events ADD COLUMN IF NOT EXISTS suc_event_id uuid;
+CREATE TABLE IF NOT EXISTS event_locations (
+    practice_id varchar(4) NOT NULL,
+    event_id uuid NOT NULL,
+    location_id uuid NOT NULL
+);
+CREATE TABLE IF NOT EXISTS event_resource_members (
+    practice_id varchar(4) NOT NULL,
+    event_id uuid NOT NULL,
+    resource_id uuid NOT NULL
+);
+CREATE TABLE IF NOT EXISTS event_sim_members (
+    practice_id varchar(4) NOT NULL,
+    event_id uuid NOT NULL,
+    service_item_lib_id uuid,
+    service_item_id varchar(12)
+);
+CREATE TABLE IF NOT EXISTS sim_groups (
+    service_item_lib_id uuid,
+    service_item_group_name varchar(12),
+    description varchar(80)
+);
+
+-- 219's wait list listing (modWaitlist): the wait list entries and the person's user-defined demographics.
+CREATE TABLE IF NOT EXISTS appointment_waitlist (
+    practice_id varchar(4) NOT NULL,
+    waitlist_id uuid NOT NULL,
+    person_id uuid,
+    interim_appt_id uuid,
+    final_appt_id uuid,
+    task_id varchar(36),
+    event_id uuid,
+    locations_text varchar(2000),
+    resource_id uuid,
+    class_id uuid,
+    begindate varchar(8),
+    enddate varchar(8),
+    begintime varchar(4),
+    endtime varchar(4),
+    duration int,
+    status varchar(1),
+    mo_ind varchar(1),
+    tu_ind varchar(1),
+    we_ind varchar(1),
+    th_ind varchar(1),
+    fr_ind varchar(1),
+    sa_ind varchar(1),
+    su_ind varchar(1),
+    delete_ind varchar(1),
+    high_priority_ind varchar(1),
+    created_by int,
+    create_timestamp timestamp,
+    modified_by int,
+    modify_timestamp timestamp
+);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS county_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS contact_seq varchar(10);
+CREATE TABLE IF NOT EXISTS person_ud (
+    person_id uuid NOT NULL,
+    ud_demo1_id uuid, ud_demo2_id uuid, ud_demo3_id uuid, ud_demo4_id uuid, ud_demo5_id uuid, ud_demo6_id uuid,
+    ud_demo7_id uuid, ud_demo8_id uuid, ud_demo9_id uuid, ud_demo10_id uuid, ud_demo11_id uuid, ud_demo12_id uuid,
+    ud_demo13_id uuid, ud_demo14_id uuid
+);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS email_ind varchar(1);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS phone_ind varchar(1);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS portal_ind varchar(1);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS sms_ind varchar(1);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS voice_ind varchar(1);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS optout_ind varchar(1);
+
+-- T-SQL's STUFF(text, start, length, insert): the text with length characters from start replaced (NULL when start
+-- lies outside the text), as the wait list listing's notification preferences call it.
+CREATE OR REPLACE FUNCTION stuff(text, integer, integer, text) RETURNS text LANGUAGE sql IMMUTABLE AS
+    'SELECT CASE WHEN $2 < 1 OR $2 > length($1) + 1 OR $3 < 0 THEN NULL ELSE overlay($1 placing coalesce($4, '''') from $2 for $3) END';
+
+-- 029's remittance profiles listing (modRemitProfile): a remittance profile library's settings.
+CREATE TABLE IF NOT EXISTS remittance_profile_mstr (
+    remittance_profile_lib_id uuid NOT NULL,
+    memorized_report_id uuid,
+    trans_desc_batch_ind varchar(1),
+    trans_desc_icn_ind varchar(1),
+    trans_use_check_date_ind varchar(1),
+    on_the_fly_ind varchar(1),
+    force_credit_ind varchar(1),
+    process_sec_adj_ind varchar(1),
+    use_cas_ind varchar(1),
+    match_remaining_bal_ind varchar(1),
+    match_units_ind varchar(1),
+    match_modifiers_ind varchar(1),
+    match_amount_ind varchar(1),
+    value_code_ind varchar(1),
+    not_post_neg_adj_ind varchar(1),
+    override_xover_ind varchar(1),
+    policy_nbr_ind varchar(1),
+    enc_pmt_code varchar(2),
+    group_co_code uuid,
+    group_cr_code uuid,
+    group_oa_code uuid,
+    group_pi_code uuid,
+    interest_report_ind varchar(1),
+    interest_enc_nbr varchar(20),
+    interest_enc_trans_id uuid,
+    secure_batches_ind varchar(1),
+    claim_adj_dist_code varchar(2),
+    create_eob_ind varchar(1),
+    batch_desc_payer_ind varchar(1),
+    batch_desc_check_ind varchar(1),
+    post_zero_pmt_code varchar(2),
+    not_post_neg_pmt_ind varchar(1),
+    current_practice_only_ind varchar(1),
+    force_enc_dist_ind varchar(1),
+    ignore_claim_id_match_ind varchar(1),
+    match_cpt4_5_char_ind varchar(1),
+    discrepancy_adjustment varchar(2)
+);
+
+-- 029's eligibility profiles listing (modEligibilityProfile): an eligibility profile library's request settings.
+CREATE TABLE IF NOT EXISTS eligibility_profile_mstr (
+    eligibility_profile_lib_id uuid NOT NULL,
+    days_in_advance int,
+    type_of_service_code varchar(30),
+    loop_2100a_nm1_01_code varchar(30),
+    loop_2100a_nm1_02_code varchar(30),
+    loop_2100a_nm1_03_value varchar(80),
+    loop_2100a_nm1_08_code varchar(30),
+    loop_2100a_nm1_09_ind varchar(1),
+    loop_2100b_nm1_01_code varchar(30),
+    loop_2100b_nm1_02_code varchar(30),
+    loop_2100b_nm1_03_value varchar(80),
+    loop_2100b_nm1_08_code varchar(30),
+    loop_2100b_nm1_09_value varchar(80),
+    loop_2100b_ref1_01_code varchar(30),
+    loop_2100b_ref1_02_value varchar(80),
+    loop_2100c_nm1_03_ind varchar(1),
+    loop_2100c_nm1_04_ind varchar(1),
+    loop_2100c_nm1_08_code varchar(30),
+    loop_2100c_nm1_09_ind varchar(1),
+    loop_2100c_ref_01_code varchar(30),
+    loop_2100c_ref_02_ind varchar(1),
+    loop_2100c_prv_01_code varchar(30),
+    loop_2100c_prv_02_code varchar(30),
+    loop_2100c_prv_03_ind varchar(1),
+    loop_2100c_dmg_02_ind varchar(1),
+    loop_2100c_dtp_01_code varchar(30),
+    loop_2100c_dtp_02_code varchar(30),
+    loop_2110c_eq_03_code varchar(30),
+    loop_2110c_eq_04_code varchar(30),
+    loop_2110c_iii_01_code varchar(30),
+    loop_2110c_iii_02_code varchar(30),
+    loop_2110c_dtp_01_code varchar(30),
+    loop_2110c_dtp_02_code varchar(30),
+    loop_2110c_dtp_03_ind varchar(1),
+    loop_2100d_ref_01_code varchar(30),
+    loop_2100d_ref_02_ind varchar(1),
+    loop_2100d_prv_01_code varchar(30),
+    loop_2100d_prv_02_code varchar(30),
+    loop_2100d_prv_03_ind varchar(1),
+    loop_2100d_dtp_01_code varchar(30),
+    loop_2100d_dtp_02_code varchar(30),
+    loop_2110d_eq_03_code varchar(30),
+    loop_2110d_eq_04_code varchar(30),
+    loop_2110d_iii_01_code varchar(30),
+    loop_2110d_iii_02_code varchar(30),
+    loop_2100b_per_04_value varchar(80),
+    loop_2100b_per_01_ind varchar(1),
+    loop_2100b_per_02_value varchar(80),
+    loop_2100b_per_03_code varchar(30),
+    loop_2100b_ref2_01_code varchar(30),
+    loop_2100b_ref2_02_value varchar(80),
+    loop_2100b_ref3_01_code varchar(30),
+    loop_2100b_ref3_02_value varchar(80),
+    loop_2100b_ref4_01_code varchar(30),
+    loop_2100b_ref4_02_value varchar(80),
+    loop_2100b_prv_01_code varchar(30),
+    loop_2100b_prv_02_ind varchar(1),
+    loop_2100b_prv_03_ind varchar(1)
+);
+
+
+-- 029's UB-92 payer/location listing (modUB92PayerLoc): a practice location's UB-92 settings for a payer and the
+-- providers linked to them.
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_override_prac_nm varchar(1);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_facility_type varchar(2);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_bill_class varchar(2);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_frequency varchar(2);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_loc79_cd varchar(10);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_loc82_cd varchar(10);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_loc83_cd varchar(10);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_loc85_cd varchar(10);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_loc7_ind varchar(1);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_loc17_ind varchar(1);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_box84_ind varchar(1);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS ub92_loc43_ind varchar(1);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS national_provider_id varchar(10);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS taxonomy_id uuid;
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS referring_prov_cd varchar(1);
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS created_by int;
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS create_timestamp timestamp;
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS modified_by int;
+ALTER TABLE practice_location_payers ADD COLUMN IF NOT EXISTS modify_timestamp timestamp;
+CREATE TABLE IF NOT EXISTS pract_loc_payers_link (
+    practice_id varchar(4) NOT NULL,
+    location_id uuid NOT NULL,
+    payer_id uuid NOT NULL,
+    provider_id uuid,
+    created_by int,
+    create_timestamp timestamp,
+    modified_by int,
+    modify_timestamp timestamp
+);
+
+-- 043's user listing (modUserList): a user's practice.
+ALTER TABLE user_mstr ADD COLUMN IF NOT EXISTS practice_id varchar(4);
+
+-- 043's practice listing (modPractice): a practice's county, numbers and claim practice.
+ALTER TABLE practice ADD COLUMN IF NOT EXISTS county_id uuid;
+ALTER TABLE practice ADD COLUMN IF NOT EXISTS esend_sender_nbr varchar(20);
+ALTER TABLE practice ADD COLUMN IF NOT EXISTS tax_id_nbr varchar(20);
+ALTER TABLE practice ADD COLUMN IF NOT EXISTS claim_practice_id varchar(4);
+ALTER TABLE practice ADD COLUMN IF NOT EXISTS ext_edit_payer_id_nbr varchar(20);
+ALTER TABLE practice ADD COLUMN IF NOT EXISTS dme_national_provider_id varchar(10);
+
+-- 010's memorized report list (frmRptList): the reports that belong to the EMR's designer, which the EPM's list leaves
+-- out.
+CREATE TABLE IF NOT EXISTS reports_emr (
+    practice_id varchar(4),
+    report_id uuid NOT NULL,
+    parent_report_id uuid
+);
+
+-- 022's ICS productivity (filed) report (NGICSProductivityFiledRpt): the station a batch was scanned at, its lock, a
+-- document's type and its recognition flag.
+ALTER TABLE batch ADD COLUMN IF NOT EXISTS station_id varchar(255);
+ALTER TABLE batch ADD COLUMN IF NOT EXISTS locked varchar(1);
+ALTER TABLE batch ADD COLUMN IF NOT EXISTS locked_by varchar(255);
+ALTER TABLE document ADD COLUMN IF NOT EXISTS doc_type_id uuid;
+ALTER TABLE document ADD COLUMN IF NOT EXISTS ocr_ind varchar(1);
+
+-- 022's ICS provider signature report (modProviderSig): a chart document's image as the patient's chart holds it,
+-- with its sign-off state and provider.
+CREATE TABLE IF NOT EXISTS patient_ics_images (
+    practice_id varchar(4) NOT NULL,
+    person_id uuid,
+    enc_id uuid,
+    document_id uuid NOT NULL,
+    signoff_status varchar(1),
+    source_product_id varchar(10),
+    provider_id uuid,
+    created_by int,
+    create_timestamp timestamp,
+    create_timestamp_tz smallint,
+    modified_by int
+);
+ALTER TABLE batch ADD COLUMN IF NOT EXISTS batch_nbr int;
+
+-- 243's collection list (modColFup): whether the payer is contracted.
+ALTER TABLE payer_mstr ADD COLUMN IF NOT EXISTS contracted_payer_ind varchar(1);
+
+-- 243's account summary (modAcctSum): the account's statement counter.
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS statement_counter int;
+
+-- 082's downtime patient listing (modDowntime): a patient's status and the reason it changed.
+CREATE TABLE IF NOT EXISTS patient_status (
+    practice_id varchar(4) NOT NULL,
+    person_id uuid NOT NULL,
+    patient_status_id uuid,
+    patient_status_rsn_chng_id uuid
+);
