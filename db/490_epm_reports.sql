@@ -274,3 +274,6 @@ CREATE TABLE IF NOT EXISTS patient_status (
     patient_status_id uuid,
     patient_status_rsn_chng_id uuid
 );
+
+-- T-SQL's MONTH() of a date held as text (082's downtime listing reads a birth date's month).
+CREATE OR REPLACE FUNCTION month(text) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS 'SELECT extract(month FROM $1::timestamp)::integer';

@@ -74,6 +74,6 @@ Module MITAREXGeneralRptsGlobals
         EndDate = 2                 ' mmReportDateType
         IsNumericPlus = 3           ' mmReportNumericType
         NonUpdateAbleCheckBox = 4   ' mmReportBooleanType
-        ShowAllEntries = 251        ' unique
+        ShowAllEntries = 6          ' mmReportCharType
     End Enum
 End Module

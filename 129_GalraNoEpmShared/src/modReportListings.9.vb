@@ -126,8 +126,8 @@ Partial Public Module modReportListings
         End If
 
         .ReportColumns(oReportColumns)
-        ' Header slot 6 carries the practice name, read from practice preferences on every run.
-        .SetReportHeader(6, CStr(gcODBC.GetPracticePref(PreferenceKeyID.MmPracticeName, False)), 1, Nothing)
+        ' Header slot 6 is whether the practice title is shown, read from practice preferences on every run.
+        .SetReportHeader(6, CStr(gcODBC.GetPracticePref(PreferenceKeyID.mmReportPracticeTitleDefault, False)), 1, Nothing)
 
         ' The header title follows the same choice as the MMStartReport title, so a
         ' dates-updated run is labelled the same in both places.
@@ -421,7 +421,7 @@ ErrorHandler:
         .ReportFilterSQLType(sReportFilterSQLType)
         .ReportColumns(oReportColumns)
         .ReportFilterFields(oReportFilterFields)
-        .SetReportHeader(6, CStr(gcODBC.GetPracticePref(PreferenceKeyID.MmPracticeName, False)), 1, Nothing)
+        .SetReportHeader(6, CStr(gcODBC.GetPracticePref(PreferenceKeyID.mmReportPracticeTitleDefault, False)), 1, Nothing)
         .SetReportHeader(1, "Downtime Patient Listing By Provider", 1, Nothing)
         .SetReportFooter(1, "Confidential", 0)
         .Go()
@@ -481,7 +481,7 @@ ErrorHandler:
         .ReportSQL(oTransSQL)
         .ReportFilterSQLType(sReportFilterSQLType)
         .ReportColumns(oReportColumns)
-        .SetReportHeader(6, CStr(gcODBC.GetPracticePref(PreferenceKeyID.MmPracticeName, False)), 1, Nothing)
+        .SetReportHeader(6, CStr(gcODBC.GetPracticePref(PreferenceKeyID.mmReportPracticeTitleDefault, False)), 1, Nothing)
         .SetReportHeader(1, "Potential Duplicate Listing", 1, Nothing)
         .SetReportFooter(1, "Confidential", 0)
         .Go()

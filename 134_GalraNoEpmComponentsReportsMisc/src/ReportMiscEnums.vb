@@ -73,10 +73,10 @@ Public Enum ListItemType
     dbReportPayers = ReportTempTbls.mmPayerTempTbl
     dbReportPersons = 194
     dbReportPractices = ReportTempTbls.mmPracticeTempTbl
-    dbReportPrimaryPayer = 195
+    dbReportPrimaryPayer = ReportTempTbls.mmPayerNameTempTbl
     dbReportProviderSubgrouping1 = ReportTempTbls.mmProviderSubgrouping1TempTbl
     dbReportProviderSubgrouping2 = ReportTempTbls.mmProviderSubgrouping2TempTbl
-    dbReportProviders = 196
+    dbReportProviders = ReportTempTbls.mmAttendPhysTempTbl
     dbReportRace = ReportTempTbls.mmUDSRace
     dbReportReasonCode1 = ReportTempTbls.mmReasonCodeSubgrouping1TempTbl
     dbReportReasonCode2 = ReportTempTbls.mmReasonCodeSubgrouping2TempTbl
@@ -86,7 +86,7 @@ Public Enum ListItemType
     dbReportRejLetterCode = 200
     dbReportReservedProviders = 201
     dbReportResources = ReportTempTbls.mmResourceTempTbl
-    dbReportSecondaryPayer = 202
+    dbReportSecondaryPayer = ReportTempTbls.mmPayerSecNameTempTbl
     dbReportServiceItems = 203
     dbReportSlidingFee = ReportTempTbls.mmSlidingFeeTempTbl
     dbReportSlidingFeeDetail = ReportTempTbls.mmSlidingFeeDetailTempTbl
