@@ -779,7 +779,7 @@ Module modODBC
                     End If
                 End If
 
-            Case TransTypeFormat.siCURRNULLCHECK
+            Case TransTypeFormat.siCURRNULLCHECK, TransTypeFormat.mmFormatNotYBlank
                 If bSwitch Then
                     If sTemp <> "Y" Then sItem = Nothing
                 End If
@@ -1021,7 +1021,7 @@ Module modODBC
                     DBFormatConvertTime(sTemp, sItem)
                 End If
 
-            Case TransTypeFormat.mmFormatDateTimeFullChar4
+            Case TransTypeFormat.mmFormatDateTimeFullChar4, TransTypeFormat.mmFormatDateTimeDateTimeTZ
                 If bSwitch Then
                     sTemp2 = sTemp
                     sTemp = Trim(Mid(sTemp, 12, 2) & Mid(sTemp, 15, 2) & Mid(sTemp, 18, 2))
@@ -1057,7 +1057,7 @@ Module modODBC
                     If Trim(sItem) = "//" Then sItem = Nothing
                 End If
 
-            Case TransTypeFormat.mmFormatDateChar9
+            Case TransTypeFormat.mmFormatDateChar9, TransTypeFormat.mmFormatDateTimeMMDDYY
                 If bSwitch Then
                     sItem = Mid(sTemp, 6, 2) & "/" & Mid(sTemp, 9, 2) & "/" & Mid(sTemp, 3, 2)
                     If Trim(sItem) = "//" Then sItem = Nothing

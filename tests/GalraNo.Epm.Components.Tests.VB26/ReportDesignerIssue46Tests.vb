@@ -49,4 +49,15 @@ Public Class ReportDesignerIssue46Tests
         End Try
     End Sub
 
+    ' The cell formats of the date-time (39), check box (45) and time-zone date-time (101) columns, as the EPM database
+    ' object formats a value read for view: a date as mm/dd/yy, Y kept and anything else empty, a date and its time.
+    <Fact>
+    Public Sub DateTimeCheckBoxAndZonedFormatsFormatTheirValues()
+        Dim db = GalraNo.Epm.MainApplication.Common.modCommon.gcODBC
+        Assert.Equal("05/01/26", db.DBFormat("2026/05/01 08:00:00.000", GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateTimeMMDDYY, True))
+        Assert.Equal("Y", db.DBFormat("Y", GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatNotYBlank, True))
+        Assert.Null(db.DBFormat("N", GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatNotYBlank, True))
+        Assert.Equal("05/01/2026 2:30 P", db.DBFormat("2026/05/01 14:30:00.000", GalraNo.Epm.Components.Odbc.TransTypeFormat.mmFormatDateTimeDateTimeTZ, True))
+    End Sub
+
 End Class
