@@ -1,7 +1,8 @@
 Imports GalraNo.Epm.Shared
 
-' The resource listing (219) from 129's listing through the filter screen (229) to the designer's rows (010): a
-' resource picked on its list tab through 144's search screen and a column's own filter narrow the rows.
+' Scheduling listings (219) from 129's listings through the filter screen (229) to the designer's rows (010): the
+' resource listing narrowed by a resource picked on its list tab through 144's search screen and a column's own
+' filter; the event listing (its default resources) narrowed by a column's own filter.
 Public Class SchedReportsIssue46Tests
     Implements IDisposable
 
@@ -13,11 +14,16 @@ Public Class SchedReportsIssue46Tests
         Exec("INSERT INTO resources (practice_id, resource_id, description, resource_type, details, interval) VALUES (@p0, 'a1111111-0000-0000-0000-000000009471', 'Exam Room 1', 'Room', 'First floor', 15)", Practice)
         Exec("INSERT INTO resources (practice_id, resource_id, description, resource_type, details, interval) VALUES (@p0, 'a2222222-0000-0000-0000-000000009471', 'Exam Room 2', 'Room', 'Second floor', 15)", Practice)
         Exec("INSERT INTO resources (practice_id, resource_id, description, resource_type, details, interval) VALUES (@p0, 'a3333333-0000-0000-0000-000000009471', 'Dr Keller', 'Provider', 'Mornings', 20)", Practice)
+        Exec("INSERT INTO events (practice_id, event_id, event, event_short, duration, details) VALUES (@p0, 'e1111111-0000-0000-0000-000000009471', 'Physical', 'PHY', 30, 'Yearly')", Practice)
+        Exec("INSERT INTO events (practice_id, event_id, event, event_short, duration, details) VALUES (@p0, 'e2222222-0000-0000-0000-000000009471', 'Flu Shot', 'FLU', 15, 'Seasonal')", Practice)
+        Exec("INSERT INTO event_resource_members (practice_id, event_id, resource_id) VALUES (@p0, 'e1111111-0000-0000-0000-000000009471', 'a1111111-0000-0000-0000-000000009471')", Practice)
         Session(Practice, Enterprise)
     End Sub
 
     Private Sub Clean()
-        Exec("DELETE FROM resources WHERE practice_id = @p0", Practice)
+        For Each table In {"resources", "events", "event_resource_members"}
+            Exec("DELETE FROM " & table & " WHERE practice_id = @p0", Practice)
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -73,6 +79,18 @@ Public Class SchedReportsIssue46Tests
         Assert.Equal({"Exam Room 1"}, picked)
         Assert.Equal({"Exam Room 1"}, report.Column("Res Name"))
         Assert.Equal({"Room"}, report.Column("Res Type"))
+    End Sub
+
+    ' Event listing: the practice's events with their short name, duration and default resource; "Shrt Equals PHY"
+    ' leaves the physical.
+    <Fact>
+    Public Sub EventListingNarrowedByAColumnsOwnFilter()
+        Dim report = RunReport(AddressOf modReportListings.MMRptEventList, Sub(filter) ColumnFilter(filter, "Shrt", "Equals", "PHY"))
+        Assert.Empty(report.Messages)
+        Assert.Equal({"Physical"}, report.Column("Event"))
+        Assert.Equal({"30"}, report.Column("Dur"))
+        Assert.Equal({"Yearly"}, report.Column("Details"))
+        Assert.Equal({"Exam Room 1"}, report.Column("Def Res"))
     End Sub
 
 End Class
