@@ -275,5 +275,80 @@ CREATE TABLE IF NOT EXISTS patient_status (
     patient_status_rsn_chng_id uuid
 );
 
--- T-SQL's MONTH() of a date held as text (082's downtime listing reads a birth date's month).
+-- T-SQL's MONTH() and DAY() of a date held as text (082's downtime listing reads a birth date's month and day).
 CREATE OR REPLACE FUNCTION month(text) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS 'SELECT extract(month FROM $1::timestamp)::integer';
+CREATE OR REPLACE FUNCTION day(text) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS 'SELECT extract(day FROM $1::timestamp)::integer';
+
+-- 082's bad address report (modBadAddr): the addresses a returned-mail run marked bad.
+CREATE TABLE IF NOT EXISTS bad_address (
+    practice_id varchar(4),
+    acct_nbr numeric(12),
+    full_name varchar(100),
+    address_line_1 varchar(55),
+    address_line_2 varchar(55),
+    city varchar(35),
+    state varchar(3),
+    zip varchar(9),
+    message varchar(255),
+    run_info varchar(100),
+    create_timestamp timestamp,
+    created_by int,
+    modify_timestamp timestamp,
+    modified_by int
+);
+
+-- 082's address change report (modAddressChng): the changes of address an address service returned.
+CREATE TABLE IF NOT EXISTS address_changes (
+    first_name varchar(60),
+    middle_name varchar(25),
+    last_name varchar(60),
+    address_line_1 varchar(55),
+    address_line_2 varchar(55),
+    city varchar(35),
+    state varchar(3),
+    zip varchar(9),
+    old_address_line_1 varchar(55),
+    old_address_line_2 varchar(55),
+    old_city varchar(35),
+    old_state varchar(3),
+    old_zip varchar(9),
+    ff_address varchar(55),
+    ff_city varchar(35),
+    ff_state varchar(3),
+    ff_zip varchar(9),
+    effective_date varchar(8),
+    type_code varchar(10),
+    info_code varchar(10),
+    client_acct_number varchar(20),
+    client_file_name varchar(100),
+    client_facility_code varchar(20),
+    record_remit_name varchar(100),
+    action_code varchar(10),
+    run_info varchar(100),
+    action_message varchar(255),
+    practice_id varchar(4),
+    person_nbr varchar(12),
+    multiple_charts_ind varchar(1),
+    create_timestamp timestamp,
+    created_by int,
+    modify_timestamp timestamp,
+    modified_by int,
+    person_id uuid
+);
+
+-- 082's person employer and person payer listings (modPersonEmployer, modPersonPayer): a person's association.
+CREATE TABLE IF NOT EXISTS person_association_xref (
+    person_id uuid NOT NULL,
+    association_id uuid NOT NULL
+);
+
+-- 082's alerts report (NGEPMAlerts): who made and changed an alert.
+ALTER TABLE patient_alerts ADD COLUMN IF NOT EXISTS created_by int;
+ALTER TABLE patient_alerts ADD COLUMN IF NOT EXISTS modified_by int;
+ALTER TABLE patient_alerts ADD COLUMN IF NOT EXISTS modify_timestamp timestamp;
+
+-- 082's data integrity report (modDataIntegNonHist): the payer of a claim.
+ALTER TABLE claims ADD COLUMN IF NOT EXISTS person_payer_id uuid;
+
+-- 082's eligibility/referral report (modEligRef): a transaction's results text.
+ALTER TABLE elig_ref_transactions ADD COLUMN IF NOT EXISTS results text;
