@@ -40,6 +40,15 @@ psql_su "-c \"SELECT pg_terminate_backend(pid) FROM pg_stat_activity WHERE datna
 psql_su "-c \"DROP DATABASE IF EXISTS $DB\""
 psql_su "-c \"CREATE DATABASE $DB OWNER $DBUSER\""
 
+# What only the server's owner may make in the database: SQL Server converts a string assigned to a
+# uniqueidentifier column (the reports' work tables take ids that other tables keep as text), as these casts do.
+su postgres -c "psql -p $PORT -d $DB -v ON_ERROR_STOP=1 -q" <<SQL
+CREATE EXTENSION IF NOT EXISTS citext;
+CREATE CAST (varchar AS uuid) WITH INOUT AS ASSIGNMENT;
+CREATE CAST (text AS uuid) WITH INOUT AS ASSIGNMENT;
+CREATE CAST (citext AS uuid) WITH INOUT AS ASSIGNMENT;
+SQL
+
 # The DSN (system-wide): driver from /etc/odbcinst.ini.
 tmp=$(mktemp)
 cat > "$tmp" <<INI

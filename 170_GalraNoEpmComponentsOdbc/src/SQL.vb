@@ -585,9 +585,9 @@ Public Enum TransTypeFormat
     Dollar = mmFormatMoney
     ' Preferences (200): the budget tab's number columns.
     Number = mmFormatInt
-    ' Another version's names (010 ReportDesigner): text, a date, a date with its time of day, and a
-    ' user's name first and last.
-    ngTransFormatNone = mmFormatText
+    ' Another version's names (010 ReportDesigner): a list without its blank entry, text, a date, a date
+    ' with its time of day, and a user's name first and last.
+    ngTransFormatNone = mmFormatNoDeselect
     General = mmFormatText
     DBCode = mmFormatText
     ATSDate = mmFormatDate

@@ -664,14 +664,21 @@ namespace SqlServer
                 else if (depth == 0 && t[i].Is("WHERE") && from >= 0) { where = i; break; }
             }
             if (from < 0)
+            {
+                SetColumnsLose(t, set, t.Count, alias);
                 return;
+            }
             int end = where < 0 ? t.Count : where;
             int tbl = Next(t, from + 1);
             int x = Next(t, tbl + 1);
             if (x >= 0 && x < end && t[x].Is("AS"))
                 x = Next(t, x + 1);
             if (tbl < 0 || x < 0 || x >= end || !string.Equals(t[x].Text.Trim('"'), alias, StringComparison.OrdinalIgnoreCase))
+            {
+                // The FROM names other tables: the target keeps its place, and SET's columns lose its name.
+                SetColumnsLose(t, set, from, alias);
                 return;
+            }
             string table = t[tbl].Text;
             string rest = Text(t, x + 1, end);
             string extraFrom = string.Empty, extraWhere = string.Empty;
@@ -692,12 +699,27 @@ namespace SqlServer
                 extraFrom = " FROM " + Text(r, j + 1, on);
                 extraWhere = Text(r, on + 1, r.Count);
             }
-            // SET x.col = ... loses the alias.
-            depth = 0;
-            for (int i = set + 1; i < from; i++)
+            SetColumnsLose(t, set, from, alias);
+            string whereText = where < 0 ? string.Empty : Text(t, where + 1, t.Count);
+            string head = "UPDATE " + table + " " + t[a].Text + " " + Text(t, set, from) + extraFrom;
+            string tail;
+            if (extraWhere.Length > 0)
+                tail = " WHERE " + extraWhere + (whereText.Length > 0 ? " AND (" + whereText + ")" : string.Empty);
+            else
+                tail = whereText.Length > 0 ? " WHERE " + whereText : string.Empty;
+            t.Clear();
+            t.AddRange(Tokenize(head + tail));
+        }
+
+        /// <summary>SET x.col = ... (between SET and <paramref name="end"/>) loses the target's name or alias x.</summary>
+        private static void SetColumnsLose(List<Tok> t, int set, int end, string alias)
+        {
+            int depth = 0;
+            for (int i = set + 1; i < end; i++)
             {
                 if (t[i].Kind == K.LParen) depth++;
                 else if (t[i].Kind == K.RParen) depth--;
+                else if (depth == 0 && t[i].Is("WHERE")) return;
                 int d = Next(t, i + 1);
                 if (depth == 0 && d == i + 1 && t[d].Kind == K.Dot && string.Equals(t[i].Text.Trim('"'), alias, StringComparison.OrdinalIgnoreCase))
                 {
@@ -709,15 +731,6 @@ namespace SqlServer
                     }
                 }
             }
-            string whereText = where < 0 ? string.Empty : Text(t, where + 1, t.Count);
-            string head = "UPDATE " + table + " " + t[a].Text + " " + Text(t, set, from) + extraFrom;
-            string tail;
-            if (extraWhere.Length > 0)
-                tail = " WHERE " + extraWhere + (whereText.Length > 0 ? " AND (" + whereText + ")" : string.Empty);
-            else
-                tail = whereText.Length > 0 ? " WHERE " + whereText : string.Empty;
-            t.Clear();
-            t.AddRange(Tokenize(head + tail));
         }
 
         /// <summary>CONVERT's and CAST's target types, and the date part of DATEADD, DATEDIFF, DATEPART, DATENAME as text.</summary>
