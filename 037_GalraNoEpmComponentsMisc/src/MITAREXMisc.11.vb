@@ -72,8 +72,8 @@ Public Enum ClaimTypeEnum
 	cueNGOther = 27
     ' The insurance screens' (060 Insurance) name for the Medicare claim type, whose payers take an MSP reason.
     ngClaimMSPPIP = ngClaimTypeMedicarePartB
-    ' The claim type the encounter payer (139) maps payers by; none above is plain Medicare.
-    Medicare = 13901
+    ' The encounter payer's (139) name for the Medicare claim type, by which it looks for a Medicare payer.
+    Medicare = ngClaimTypeMedicarePartB
 End Enum
 
 ''' <summary>
