@@ -246,6 +246,9 @@ Partial Public Class NGEPMCDBADO
         Dim iCols As Short
         Dim lRows As Integer
         Dim lNow As Integer = CInt(DateAndTime.Timer)
+        ' InitApp builds the where clauses before the login sets the user: once the user differs, they are built again
+        ' (as GetPracticePref does for a changed practice), so every cache reads the signed-in user's rows.
+        If mcApp.UserID <> mcMisc.User Then mcApp.InitWhere()
         Dim lLast As Integer = mcApp.GetLastTimer(eCacheName)
 
         If lLast <> 0 AndAlso lNow >= lLast AndAlso lNow - lLast < mcApp.GetTimerInc(eCacheName) Then Return -1

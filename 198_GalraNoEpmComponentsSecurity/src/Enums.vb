@@ -779,27 +779,29 @@ Public Enum PermPosModule
     ' Other versions' names (113 BusinessModel): the balance control and charge entry modules.
     ModuleBalanceControl = ngBalanceControlSecure
     Charges = ngChargeEntrySecure
-    ' Names the insurance screens (060 Insurance) use; no member above stands for them.
-    omConfidentialWarning = 9801
-    ' Person lookup (094): names its screens use.
-    AccountManagement = 9401
-    Appointments = 9402
-    modPatRegApplicationMaint = 9403
-    mpmSearchResultsEmergrent = 9404
-    ngePersByGPI = 9405
-    ngiPPMEmp = 9406
-    ngModPatient = 9407
-    ngUDSDemoData = 9408
-    PA_PN2_PERSON = 9409
-    PA_PN3_PERSON_PRIVACY = 9410
-    PatientsProviders = 9411
+    ' Names the insurance screens (060 Insurance) use: its employer form's module.
+    omConfidentialWarning = ngMFEmployerSecure
+    ' Person lookup (094): names its screens use. A module that no member above stands for takes a
+    ' position that neither this list nor PermPosOperation uses, inside the permission set's system
+    ' positions (0 to 999, four strings of 250), so it stays refused until a group grants it.
+    AccountManagement = 988
+    Appointments = ngAppointmentSecure
+    modPatRegApplicationMaint = 989
+    mpmSearchResultsEmergrent = 990
+    ngePersByGPI = 991
+    ngiPPMEmp = ngMFEmployerSecure
+    ngModPatient = ngPersonMaintSecure
+    ngUDSDemoData = 992
+    PA_PN2_PERSON = 993
+    PA_PN3_PERSON_PRIVACY = 994
+    PatientsProviders = ngPersonProviderSecure
     PersonDemographics = ngPersonMaintSecure
-    PositionEmployer = 9413
+    PositionEmployer = ngMFEmployerSecure
     ' Scanner (025): its form checks this module only for the patient picture, so it is the person picture's.
     Scanner = ngPersonPictureSecure
-    subPM = 9414
-    ' Preferences (200): names its screens use; the numbered ones have no counterpart above.
+    subPM = ngMFEmployerSecure
+    ' Preferences (200): names its screens use.
     mmUserPreferences = ngUserPreferenceSecure
-    ' Another version's names (010 ReportDesigner): no module above stands for it; a new value, refused until granted.
-    ngReportTasks = 10001
+    ' Another version's name (010 ReportDesigner): no module above stands for it; a free position, refused until granted.
+    ngReportTasks = 995
 End Enum

@@ -328,12 +328,26 @@ Partial Public Class MITAREXApp
         ' column can go in either list, but not in both.
         sCols = "as_require_ud11_ind, as_require_ud12_ind, as_require_ud13_ind, as_require_ud14_ind, as_prompt_enc_auth_ind, as_prompt_enc_auth_count, as_prompt_unit_auth_ind, as_prompt_unit_auth_count, as_prompt_maxamt_auth_ind, as_prompt_maxamt_auth_count"
 
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", as_multi_contact_nbrs_ind, as_appt_date_as_string_ind "
         matCache(23).sColumns = sCols
         sCols = "practice_id, practice_name, "
         ' The literal null occupies a result position with no data, so any column added after it
         ' lands one position further on.
         sCols = sCols & "address_line_1, address_line_2, city, state, zip, phone, country_id, null"
 
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", void_playbook_proc_ind, web_unapp_enc_query_count, charge_disc_ind, bad_debt_unapplied_ind, anes_time_units_ind, sf_payer_override_line_ind, enterprise_agreement_ind, code_auto_lock_ind "
+        sCols = sCols & ", enterprise_agreement_amt, superbill_auto_lock_ind, lock_pos_simple_chg_ind, batch_grouping_in_percent, rts_sender_name_suffix_ind, rts_one_submission_payer_ind, pat_responsibility_ind, multi_copay_ind "
+        sCols = sCols & ", fin_info_show_enc_nbr, pat_resp_elig_benefit, pat_resp_fin_info, enc_lookup_hic_search_ind, enc_pat_prev_self_run, enc_worklist_workflow, display_enc_ins_benefit, enc_based_insurance "
+        sCols = sCols & ", presave_ins_card_ind, pat_resp_elig_pcp_name, pat_resp_fin_verified_by, triggered_elig_ref, req_ncpdp_birth_date_ind, ext_mpi_show_expired_ind, req_ncpdp_gender_ind, save_temp_external_id_ind "
+        sCols = sCols & ", ssn_mask_ind, license_24h_prov1_label, license_24h_prov2_label, license_prov10_label, license_prov1_label, license_prov2_label, license_prov3_label, license_prov4_label "
+        sCols = sCols & ", license_prov5_label, license_prov6_label, license_prov7_label, license_prov8_label, license_prov9_label, chrt_req_address_ind, chrt_req_city_ind, chrt_req_state_ind "
+        sCols = sCols & ", chrt_req_zip_ind, chrt_req_notification_pref_ind, csp_allergies_ind, csp_billing_ind, csp_chart_prep_ind, csp_com_ind, csp_documents_ind, csp_insurance_ind "
+        sCols = sCols & ", csp_medications_ind, csp_problems_ind, csp_referrals_reports_ind, display_percent_pov_ind, privacy_tab_ind, person_tab_order_ind, chrt_req_state_license1_ind, chrt_req_state_license2_ind "
+        sCols = sCols & ", ext_person_company, ssn_is_person_nbr_ind, person_consent_wording_ind, person_email_ind, view_by_provider_ind, cm_disallow_payer_seq_edit_ind, global_copays_ind, post_unposted_batches_ind "
+        sCols = sCols & ", pat_profile_request_ind, bypass_def_ssn_ind, pat_demo_verification_ind, dupe_hins_by_ssn, dupe_hins_by_name_dob, short_agency_ind, ref_prov_list_ind, rev_billing_ind "
+        sCols = sCols & ", med_reconcile_ind, col_fup_all_fin_class_ind, edr_financial_rpt_ind, web_services_user_name, override_hide_discount_ind, ssn_no_mask_ind, rpt_security_off_ind, rpt_show_no_security_ind "
         matCache(3).sColumns = sCols
 
         sCols = "stmt_break_type, stmt_min_amt_ind, stmt_min_amt, stmt_pat_only_ind, "
@@ -358,6 +372,8 @@ Partial Public Class MITAREXApp
         sCols = sCols & " stmt_outsource_ind, stmt_force_update_date_ind, stmt_count_min_dol_amt, stmt_count_min_perc_amt, "
         sCols = sCols & " appt_fee_ticket_details, enc_fee_ticket_details, stmt_order_by_name_ind, stmt_edi_upload_ind, "
         sCols = sCols & " stmt_edi_acct_id, stmt_edi_username, stmt_edi_practice_id, stmt_edi_password, stmt_show_full_name_ind, last_enc_diags_ind, stmt_min_to_amt, stmt_suppress_ssn_ind "
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", primary_claim_form, stmt_export_notice_days "
         matCache(4).sColumns = sCols
 
         sCols = "ud_enc1, ud_enc2, ud_enc3, ud_enc4, "
@@ -384,6 +400,8 @@ Partial Public Class MITAREXApp
         sCols = sCols & "ud_chart5_req_ind, ud_chart6_req_ind, ud_chart7_req_ind, ud_chart8_req_ind "
 
 
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", ud_patient_id_label, ud_person_church, ud_person_language, ud_person_race, ud_person_religion "
         matCache(5).sColumns = sCols
 
         sCols = "alerts_paccount_ind, alerts_pchart_ind, alerts_penc_ind, "
@@ -393,6 +411,8 @@ Partial Public Class MITAREXApp
         sCols = sCols & "alerts_ptask_ind, alerts_atask_ind, alerts_refschedsysalerts_ind, alerts_psyspendingcharges_ind, "
         sCols = sCols & "alerts_aunapppmts_ind, alerts_vunapppmts_ind, alerts_payercheckin_ind, alerts_payercheckout_ind, alerts_outsource_ind, alerts_pappt_ind, alerts_pat_balance_ind,  "
         sCols = sCols & " alerts_open_cases_ind "
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", rebill_prompt_ind, dupe_payer_check_ind, pcid_ssn_dup_chk, pcid_demog_dup_chk, pcid_ssn_all_to_ex_page_ind, pcid_ssn_to_ex_page "
         matCache(6).sColumns = sCols
 
         sCols = "require_subject_ind, require_details_ind, require_status_ind, "
@@ -418,6 +438,12 @@ Partial Public Class MITAREXApp
         sCols = sCols & "def_aexpress_tran, def_discover_tran, def_debit_tran, def_echk_tran, def_brilelix_pay_tran, def_optik_pay_tran ,def_contract_amt_ind,def_transaction_notes_ind, "
         sCols = sCols & "def_item_billbottom_ind "
 
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", et_trx_msg_visa, et_trx_msg_visa_credit, et_trx_msg_mastercard, et_trx_msg_mastercard_credit, et_trx_msg_debit, et_trx_msg_debit_credit, et_trx_msg_echeck, def_contract_assign_benefits "
+        sCols = sCols & ", def_copay_tran, def_self_pay_assign_benefits, def_obsolete_sim_id, def_spread_type_pat_adj, def_spread_marking, def_adj_pat_inv_tran, def_adj_pat_svc_tran, def_pay_cardserve_tran "
+        sCols = sCols & ", def_pay_cashnet_tran, def_pay_cash_tran, def_pay_pat_inv_tran, def_pay_pat_svc_tran, def_pay_planetauth_tran, def_pay_touchnet_tran, def_unapp_acct_refund_tran, def_unapp_inv_refund_tran "
+        sCols = sCols & ", def_etran_pay_tran, def_auto_adj_ins_tran, def_auto_adj_pat_tran, def_ssn, def_pat_bal_ud_date_filter, def_pat_bal_fin_class_filter, def_pat_bal_show_enabled, def_pat_bal_service_date_filter "
+        sCols = sCols & ", def_pat_bal_post_date_filter, def_pat_bal_disch_date_filter, def_pat_bal_billing_date_filter, def_pat_bal_admit_date_filter "
         matCache(8).sColumns = sCols
 
         sCols = "remit_to, print_lead_days, bad_debt_credit, bad_debt_debit, "
@@ -481,10 +507,17 @@ Partial Public Class MITAREXApp
         sCols = sCols & ",notification_pref_ind , def_notification_pref_ind "
         sCols = sCols & ",chrt_req_alt_phone_ind, chrt_req_cell_phone_ind, chrt_req_email_ind, chrt_req_sec_hm_phone_ind, chg_addtl_provider_ind, prevent_bad_debt_ind "
         sCols = sCols & ", cob_balance_allowed_ind, cob_balance_billed_ind, single_base_unit_enc_ind "
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", et_card_show_on_file_ind, et_visa_credit_ind, et_debit_credit_ind, et_mastercard_credit_ind, add_payers_to_person_ind, adj_fee_sched_obligation_ind, post_chg_locked_enc_ind, bad_debt_skip_new_trans_ind "
+        sCols = sCols & ", bill_hold_days_uninsured, cm_ins_from_enc_ind, benefit_max_calc, checkin_lock_enc_ind, hold_posted_charges_ind, enforce_primary_payer_pmts_ind, unapp_post_as_payment_ind, facility_billing_ind "
+        sCols = sCols & ", failed_enc_lock_event_day_ind, feature_sliding_fee_ind, locked_enc_chg_delete_ind, locked_enc_ins_chg_delete_ind, ins_estimate_ind, failed_enc_lock_event_ind, batch_mgmt_ind, post_eob_locked_enc_ind "
+        sCols = sCols & ", bd_enc_sub_status_ind, bill_hold_uninsured_ind, void_chg_workflow_ind, void_emr_claim_data_ind "
         matCache(22).sColumns = sCols
 
         sCols = "apply_tx_by_line_ind,enable_tx_charges_ind,tax_rate_library_id,tx_exmpt_ind,tx_exmpt_lib_id,apply_tx_rx_status_ind,"
         sCols = sCols & "summarize_tx_by_line_ind,rollup_tx_on_corresp_ind,rollup_caption"
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", tx_pat_transfer_ind "
         matCache(24).sColumns = sCols
 
         ' The user preference list is built directly on the field instead of through sCols. The
@@ -538,6 +571,8 @@ Partial Public Class MITAREXApp
         sCols = sCols & "rendering_display_ind, referring_display_ind, location_display_ind, "
         sCols = sCols & "acct_bal_display_ind, enc_bal_display_ind, enc_ins_bal_display_ind, enc_pat_pay_display_ind, "
         sCols = sCols & "cob1_bal_display_ind, cob2_bal_display_ind, cob3_bal_display_ind "
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", sort_encounters_by, default_current_doc_type_ind "
         matCache(21).sColumns = sCols
 
         matCache(15).sColumns = "max_chart_notes_bytes, external_id_ind, external_id_description, provider_subgrouping1, provider_subgrouping2, NYHCRA_ind, clinic_rate_site_ind, ud_demo1, ud_demo2, ud_demo3, ud_demo4, require_ud_demo1_ind, require_ud_demo2_ind, require_ud_demo3_ind, require_ud_demo4_ind, require_ud_demo1_chart_ind, require_ud_demo2_chart_ind, require_ud_demo3_chart_ind, require_ud_demo4_chart_ind, practice_payers_ind, practice_providers_ind, practice_facility_ind, stored_proc_path, stored_proc_display, EMR_manual_charge_process_ind, save_chart_note_ind, archive_claim_files_ind, rvu1, rvu2, rvu3, rvu4, third_millenium_file_ind, archive_statements_ind, archive_era_files_ind, location_subgrouping1, location_subgrouping2, self_pay_description, ext_manual_charge_process_ind, payer_subgrouping1, payer_subgrouping2, archive_ack_files_ind, tasks_claim_edits_ind, tasks_bill_proc_ind, ics_impersonate_ind,ics_impersonate_user,ics_impersonate_domain,ics_impersonate_password,ics_enable_cat_ind, ics_max_search_results,ics_storage_path, ud_demo5, ud_demo6, ud_demo7, ud_demo8, ud_demo9, ud_demo10, require_ud_demo5_ind, require_ud_demo6_ind, require_ud_demo7_ind, require_ud_demo8_ind, require_ud_demo9_ind, require_ud_demo10_ind, require_ud_demo5_chart_ind, require_ud_demo6_chart_ind, require_ud_demo7_chart_ind, require_ud_demo8_chart_ind, require_ud_demo9_chart_ind, require_ud_demo10_chart_ind, entity_ind, write_EPM_info_to_XML_ind, clinic_rate_site_ind, archive_277_files_ind,ics_remote_scanning_ind, ud_demographic1, ud_demographic2, ud_demographic3, ud_demographic4, require_ud_demographic1_ind, require_ud_demographic2_ind, require_ud_demographic3_ind, require_ud_demographic4_ind, enterprise_patient_alert_ind,compress_image_ind, uds_field_ind, intrf_reorder_charges_ind, req_homeless_uds_ind, req_mig_wrkr_uds_ind, req_lang_bar_uds_ind, req_prim_cov_uds_ind, location_mstr_caption, ics_chart_alert_ind, rvu5, rvu6, rvu7, rvu8,max_ocr_documents, lookup_ud_demo_nbr, ics_max_scanning_services, ics_max_dpi,enterprise_chart_ind, contract_subgrouping1, contract_subgrouping2, req_pub_hsng_pri_care_uds_ind, req_school_hlth_ctr_uds_ind, enterprise_pat_bal_alert_ind, multi_co_pay_ind,practice_quick_file_ind, external_id, EMPI_url, reason_code_subgrouping1, reason_code_subgrouping2, batch_groupings_ind, req_race_ind, req_ethnicity_ind, req_tribal_affiliation_uds_ind, req_blood_quantum_uds_ind, req_veteran_status_uds_ind, ics_printwatermark_ind, ics_watermark_text, ics_watermark_orientation, ics_watermark_fontsize, req_comm_code_ind, enterprise_case_ind, req_head_household_ind, req_ihs_el_sts_uds_ind, req_trib_class_uds_ind, req_decendancy_uds_ind, req_fam_info_uds_ind, ud_demo11, ud_demo12, ud_demo13, ud_demo14, require_ud_demo11_ind, require_ud_demo12_ind, require_ud_demo13_ind, require_ud_demo14_ind, ethnicity_show_general_ind, race_show_general_ind, ethnicity_show_UDS_ind, race_show_UDS_ind, require_ud_demo11_chart_ind, require_ud_demo12_chart_ind, require_ud_demo13_chart_ind, require_ud_demo14_chart_ind, cc_process_ind, cc_vendor_1_ind, cc_vendor_2_ind, cc_vendor_1_user_name, cc_vendor_1_pwd, cc_vendor_2_user_name, cc_vendor_2_pwd, cc_vendor_1_name, cc_vendor_2_name, adv_sim_mode_ind, defined_pricing1_name, defined_pricing2_name, pricing_region_selfpay_lib_id, pricing_region_lib_id, recur_rental_billing_ind, trans_batch_category_ind, trans_batch_category, task_subgrouping1, task_subgrouping2, diagnosis_subgrouping1, diagnosis_subgrouping2,birth_mothers_name_ind,ud_vendor_match1,ud_vendor_match2,ud_vendor_match3,ud_vendor_match4,ud_vendor_match5,ud_vendor_match6,ud_vendor_match7,ud_vendor_match8,ud_vendor_match9,ud_vendor_match10,def_lib_if_sIM_not_found_ind,req_eff_loc_pricing_reg_ind "
@@ -556,6 +591,8 @@ Partial Public Class MITAREXApp
         sCols = sCols & "as_we_ind, as_th_ind, as_fr_ind, as_sa_ind, as_su_ind, "
         sCols = sCols & "as_np_ind, as_nearest_location,as_default_distance_ind, as_def_end_time_interval, as_susp_apt_srch_frm_wl_ind, "
         sCols = sCols & "as_dis_res_int_multi_ind, as_appt_link_resched_ind, as_disp_wkflow_sts_clr_ind, as_disp_event_color_ind, as_refresh_lookup_ind "
+        ' Columns that PreferenceKeyID's members read by their place after those above (each member names its column).
+        sCols = sCols & ", as_job_detail_tos_ind "
         matCache(11).sColumns = sCols
 
         sCols = "appt_date_ind, appt_time_ind, appt_event_desc_ind, appt_event_duration_ind, appt_resources_ind, appt_details_ind, "

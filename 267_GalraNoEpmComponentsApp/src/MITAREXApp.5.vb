@@ -457,7 +457,6 @@ Public Enum CacheNameEnum
 	ngWebfolders2PrefCache
 	ngPracticePref54Cache
 	ngAnalyticsPrefCache
-	ngUserPref54Cache
 	ngUserAppPrefCache
 	ngPracCDSConfig
 	ngPracCoding
@@ -478,6 +477,8 @@ Public Enum CacheNameEnum
 	ngPracticePrefCache = ngCacheNamePracticePrefs
 	ngPracPrefCache = ngCacheNamePracticePrefs
 	ngUserPrefCache = ngCacheNameUserPrefs
+	' GetUserPref's user cache of the keys from 7000 up: InitApp's only user cache with that base.
+	ngUserPref54Cache = ngCacheNameWLMgrDisplayPrefs
 	ngEnterprisePrefCache = ngCacheNameEnterprise
 	ngEntPrefCache = ngCacheNameEnterprise
 	ngAppointmentSchedulingPrefCache = ngCacheNameASPrefs
@@ -612,13 +613,14 @@ Public Enum EnterprisePreferenceKeyID
 	Charge_Posting_Hold_Enabled = 4301
 	PREF_PMA_COPAY_SPECIALTY = 4302
 	' Card-payment gateway settings of the enterprise (178 PaymentProcessing): which gateways are on,
-	' the name each is shown by, and the gateway sign-in.
-	CPPEnableTransfirst = 4201
-	CPPEnableInstamed = 4202
-	CPPTransfirstBrandName = 4203
-	CPPInstamedBrandName = 4204
-	CPPTransFirstUserName = 4205
-	CPPTransFirstPassword = 4206
+	' the name each is shown by, and the gateway sign-in. They are the enterprise's card vendors, vendor
+	' 1 being Instamed and vendor 2 Transfirst, as a practice's cc_vendor_id numbers them.
+	CPPEnableTransfirst = mmEntCCVendor2Ind
+	CPPEnableInstamed = mmEntCCVendor1Ind
+	CPPTransfirstBrandName = mmEntCCVendor2Name
+	CPPInstamedBrandName = mmEntCCVendor1Name
+	CPPTransFirstUserName = mmEntCCVendor2Uname
+	CPPTransFirstPassword = mmEntCCVendor2Pwd
 	mmEntICSPracticeQuickFile = 4107
 	mmEntExternalID = 4108
 	mmEntEMPIUrl = 4109
