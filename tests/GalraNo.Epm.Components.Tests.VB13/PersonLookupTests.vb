@@ -13,6 +13,8 @@ Public Class PersonLookupTests
         Clean()
         m_Session.Exec("INSERT INTO person (person_id, enterprise_id, practice_id, person_nbr, last_name, first_name, sex, date_of_birth, expired_ind) VALUES (@p0, @p1, @p2, '000000946101', 'Zzlookup', 'Ada', 'F', '19800102', 'N')", PersonId, m_Session.EnterpriseId, m_Session.PracticeId)
         m_Session.Exec("INSERT INTO patient (enterprise_id, practice_id, person_id, med_rec_nbr) VALUES (@p0, @p1, @p2::uuid, '946101')", m_Session.EnterpriseId, m_Session.PracticeId, PersonId)
+        ' The user's preferences row, which the lookup's row limit reads (people_lookup_limit).
+        m_Session.Exec("INSERT INTO epm_user_pref (user_id, people_lookup_limit) VALUES (@p0, 50)", m_Session.UserId)
         For seqno As Integer = 1 To 4
             m_Session.Exec("INSERT INTO gperms (group_id, seqno, info) VALUES (@p0, @p1, @p2)", m_Session.UserId, seqno, New String("_"c, 250))
         Next
@@ -20,6 +22,7 @@ Public Class PersonLookupTests
 
     Private Sub Clean()
         m_Session.Exec("DELETE FROM gperms WHERE group_id = @p0", m_Session.UserId)
+        m_Session.Exec("DELETE FROM epm_user_pref WHERE user_id = @p0", m_Session.UserId)
         m_Session.Exec("DELETE FROM patient WHERE person_id = @p0::uuid", PersonId)
         m_Session.Exec("DELETE FROM person WHERE person_id = @p0", PersonId)
     End Sub
