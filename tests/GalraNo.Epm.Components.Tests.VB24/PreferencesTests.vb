@@ -69,14 +69,6 @@ Public Class PreferencesTests
         Return messages
     End Function
 
-    ''' <summary>
-    ''' The only messages the screens show: the database object's answer for the preferences whose keys no file gives
-    ''' a number for (267's PreferenceKeyID from 200001 on), which no cache holds.
-    ''' </summary>
-    Private Shared Sub UnnumberedPreference(ByVal message As String)
-        Assert.Matches("^NGEPMODBC::NGEPMCDB::Get(Prac|User)Pref - Invalid (practice|user) preference\.", message)
-    End Sub
-
     ' The user's preferences are read into the screen and a change is saved to the user's row.
     <Fact>
     Public Sub UserPreferencesAreReadAndAChangeIsSaved()
@@ -93,7 +85,7 @@ Public Class PreferencesTests
                                         CType(Member(form, "chkFeeTicketPreview"), CheckBox).CheckState = CheckState.Checked
                                         CType(Member(form, "cmdOK"), Button).PerformClick()
                                     End Sub, eventError)
-                Assert.All(messages, AddressOf UnnumberedPreference)
+                Assert.Empty(messages)
                 Assert.Null(eventError)
                 Assert.Equal(300, CInt(limit))
                 Assert.Equal("Y/300/94401", s.Value("SELECT fee_ticket_preview_ind || '/' || people_lookup_limit || '/' || modified_by FROM epm_user_pref WHERE user_id = @p0", UserId))
@@ -109,6 +101,8 @@ Public Class PreferencesTests
         Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
             s.Exec("DELETE FROM as_prefs WHERE user_id = @p0", UserId)
             s.Exec("INSERT INTO as_prefs (practice_id, user_id, user_pref_id, as_appointment_conf_ind, as_kept_appts_ind) VALUES (@p0, @p1, @p2, 'Y', 'N')", PracticeId, UserId, DefaultKey)
+            ' The practice's appointment increment, which the screen builds its start-time list from (practice_as).
+            s.Exec("INSERT INTO practice_as (row_id, practice_id, as_def_increment) VALUES ('f4410000-0000-0000-0000-000000000001', @p0, '15')", PracticeId)
             s.Open()
             Dim confirmed As Boolean = False
             Dim eventError As Exception = Nothing
@@ -119,12 +113,13 @@ Public Class PreferencesTests
                                         CType(Member(form, "chkKeptAppts"), CheckBox).CheckState = CheckState.Checked
                                         CType(Member(form, "cmdOK"), Button).PerformClick()
                                     End Sub, eventError)
-                Assert.All(messages, AddressOf UnnumberedPreference)
+                Assert.Empty(messages)
                 Assert.Null(eventError)
                 Assert.True(confirmed)
                 Assert.Equal("Y/Y", s.Value("SELECT as_appointment_conf_ind || '/' || as_kept_appts_ind FROM as_prefs WHERE user_id = @p0", UserId))
             Finally
                 s.Exec("DELETE FROM as_prefs WHERE user_id = @p0", UserId)
+                s.Exec("DELETE FROM practice_as WHERE practice_id = @p0", PracticeId)
             End Try
         End Using
     End Sub
