@@ -2,10 +2,7 @@ Imports GalraNo.Epm.Components.BusinessModel
 Imports GalraNo.Epm.Components.PaymentProcessing
 
 ' Card payments (178) through their public entry: the payment screen (PaymentProcessing, made with the session
-' objects of the EPM start and handed the payment transaction, then Go), and the rules of its engine. The card and
-' check methods a practice takes, and the processor its payments go to, are practice preferences that 267 names under
-' keys of another version (9101-9120) and no preference cache holds, so no method can be chosen and no sale reaches
-' the processor (stubs/CardProcessor, which declines every sale).
+' objects of the EPM start and handed the payment transaction, then Go), and the rules of its engine.
 Public Class PaymentProcessingTests
 
     ' Process pressed on the screen of a 25.50 payment before a card or account is entered: the screen's own check
