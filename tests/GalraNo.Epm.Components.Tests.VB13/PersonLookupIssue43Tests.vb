@@ -74,4 +74,22 @@ Public Class PersonLookupIssue43Tests
         Assert.Contains(PersonId, Assert.Single(asItems))
     End Sub
 
+    ' The person screens' modules that the first commit names and numbers nowhere (198's PermPosModule) lie inside the
+    ' permission set's positions: a user whose group holds every right is granted each, where a position past the set
+    ' stopped the screens with "Index was out of range".
+    <Fact>
+    Public Sub PersonScreensModulesAreRightsOfThePermissionSet()
+        ' Signed on again now that the group's rights are written.
+        Assert.True(m_Session.Security.LoginByPass(m_Session.UserId, m_Session.PracticeId))
+        Dim modules = {GalraNo.Epm.Components.Security.PermPosModule.AccountManagement, GalraNo.Epm.Components.Security.PermPosModule.modPatRegApplicationMaint,
+                       GalraNo.Epm.Components.Security.PermPosModule.mpmSearchResultsEmergrent, GalraNo.Epm.Components.Security.PermPosModule.ngePersByGPI,
+                       GalraNo.Epm.Components.Security.PermPosModule.ngUDSDemoData, GalraNo.Epm.Components.Security.PermPosModule.PA_PN2_PERSON,
+                       GalraNo.Epm.Components.Security.PermPosModule.PA_PN3_PERSON_PRIVACY, GalraNo.Epm.Components.Security.PermPosModule.ngModPatient,
+                       GalraNo.Epm.Components.Security.PermPosModule.PatientsProviders, GalraNo.Epm.Components.Security.PermPosModule.PositionEmployer}
+        Assert.All(modules, Sub(m)
+                                Assert.True(m_Session.Security.CheckModuleViewAccess(m))
+                                Assert.True(m_Session.Security.CheckModuleAddAccess(m))
+                            End Sub)
+    End Sub
+
 End Class
