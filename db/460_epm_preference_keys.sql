@@ -1,7 +1,8 @@
 -- 267's preference caches (InitApp) and the keys of PreferenceKeyID that read them (issue 43): the columns
 -- that PreferenceKeyID's members read after each cache's first-commit columns, the transaction code list
 -- (tran_code_mstr, InitApp's entry 12) and the appointment tooltip columns (as_tooltip_prefs, entry 20).
--- Flags char(1), ids and transaction codes varchar(36), the rest varchar(255); a new installation holds no rows.
+-- Flags char(1), ids and transaction codes varchar(36), counts of days or rows integer (0, none, unless set), the rest
+-- varchar(255); a new installation holds no rows.
 
 
 ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS et_card_show_on_file_ind char(1);
@@ -12,7 +13,7 @@ ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS add_payers_to_person_ind char
 ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS adj_fee_sched_obligation_ind char(1);
 ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS post_chg_locked_enc_ind char(1);
 ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS bad_debt_skip_new_trans_ind char(1);
-ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS bill_hold_days_uninsured varchar(255);
+ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS bill_hold_days_uninsured integer DEFAULT 0;
 ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS cm_ins_from_enc_ind char(1);
 ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS benefit_max_calc varchar(255);
 ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS checkin_lock_enc_ind char(1);
@@ -34,7 +35,7 @@ ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS void_chg_workflow_ind char(1)
 ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS void_emr_claim_data_ind char(1);
 
 ALTER TABLE practice ADD COLUMN IF NOT EXISTS void_playbook_proc_ind char(1);
-ALTER TABLE practice ADD COLUMN IF NOT EXISTS web_unapp_enc_query_count varchar(255);
+ALTER TABLE practice ADD COLUMN IF NOT EXISTS web_unapp_enc_query_count integer DEFAULT 0;
 ALTER TABLE practice ADD COLUMN IF NOT EXISTS charge_disc_ind char(1);
 ALTER TABLE practice ADD COLUMN IF NOT EXISTS bad_debt_unapplied_ind char(1);
 ALTER TABLE practice ADD COLUMN IF NOT EXISTS anes_time_units_ind char(1);
@@ -173,7 +174,7 @@ ALTER TABLE practice_alerts ADD COLUMN IF NOT EXISTS pcid_ssn_all_to_ex_page_ind
 ALTER TABLE practice_alerts ADD COLUMN IF NOT EXISTS pcid_ssn_to_ex_page varchar(255);
 
 ALTER TABLE practice_forms ADD COLUMN IF NOT EXISTS primary_claim_form varchar(255);
-ALTER TABLE practice_forms ADD COLUMN IF NOT EXISTS stmt_export_notice_days varchar(255);
+ALTER TABLE practice_forms ADD COLUMN IF NOT EXISTS stmt_export_notice_days integer DEFAULT 0;
 
 ALTER TABLE practice_as ADD COLUMN IF NOT EXISTS as_multi_contact_nbrs_ind char(1);
 ALTER TABLE practice_as ADD COLUMN IF NOT EXISTS as_appt_date_as_string_ind char(1);

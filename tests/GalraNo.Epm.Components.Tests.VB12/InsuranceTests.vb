@@ -40,6 +40,8 @@ Public Class InsuranceTests
             Dim payer = Guid.NewGuid().ToString().ToUpper()
             Try
                 s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type, city) VALUES (@p0, 'Zebra Mutual 9372', 'CI', 'Springfield')", payer)
+                ' The user's preferences row, which the lookup's row limit reads (payer_lookup_limit).
+                s.Exec("INSERT INTO epm_user_pref (user_id, payer_lookup_limit) VALUES (@p0, 50)", s.UserId)
                 Dim oIns As New ZENREROInsurance(s.Misc, s.ODBC, s.EventSettings, s.PlayBook, s.Security, s.License, s.SigEvents)
                 oIns.Mode = ZENREROInsurance.InsuranceMaintenanceMode.ngInsurancePayerLookup
                 oIns.EnterpriseID = s.EnterpriseId
@@ -59,6 +61,7 @@ Public Class InsuranceTests
                 Assert.Equal(vbTab & payer & vbTab & "Zebra Mutual 9372" & vbTab & vbTab & vbTab & "CI" & vbTab & vbTab & "Springfield", found.Substring(0, found.IndexOf("Springfield") + 11))
             Finally
                 s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM epm_user_pref WHERE user_id = @p0", s.UserId)
             End Try
         End Using
     End Sub
