@@ -863,7 +863,7 @@ proc_exit:
 
 		With mobjTimeStamp
 			.Sql = "CHECK"
-			.Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and batch_nbr = '" & Replace(Parent.Index, "'", "''") & "' and batch_date = '" & ConvertDB(Parent.BatchDate) & "'"
+			.Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and batch_nbr = '" & Replace(Parent.BatchNumber, "'", "''") & "' and batch_date = '" & ConvertDB(Parent.BatchDate) & "'"
 			.Table = "transactions"
 		End With
 
