@@ -8,8 +8,7 @@ namespace GalraNo.GaldaRel.Interfaces.Tests
     // An online account payment as the portal's queue processor (095's NGBizModelProxy) hands it to the EPM business
     // model wrapper (001's NextMDEPMBizModel over 113's MITAREXBizModel): the wrapper is given the EPM database's DSN
     // (NGProd, the SQL Server stand-in of db/setup.sh) and the practice's user, and the payment goes into the day's
-    // patient-pay batch of the practice, which it finds or makes (batches and batch_groups). The payment itself then
-    // loads the account's charges through the procedure ng_express_load_charges, which no file holds.
+    // patient-pay batch of the practice, which it finds or makes (batches and batch_groups).
     public class AccountPaymentIssue44Tests : IDisposable
     {
         private const string Enterprise = "99552", Practice = "9552";
