@@ -75,8 +75,9 @@ CREATE OR REPLACE FUNCTION getdate() RETURNS timestamp LANGUAGE sql VOLATILE AS 
 CREATE OR REPLACE FUNCTION getutcdate() RETURNS timestamp LANGUAGE sql VOLATILE AS $$SELECT tsql_datetime((clock_timestamp() AT TIME ZONE 'UTC')::timestamp)$$;
 
 CREATE OR REPLACE FUNCTION isnull(anycompatible, anycompatible) RETURNS anycompatible LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1, $2)';
--- ISNULL of a number and a string is a number: SQL Server converts the string ('' is 0).
-CREATE OR REPLACE FUNCTION isnull(integer, text) RETURNS integer LANGUAGE sql IMMUTABLE AS $$SELECT coalesce($1, CASE WHEN trim($2) = '' THEN 0 ELSE $2::integer END)$$;
+-- ISNULL of a number and a string, as the code compares it with a string (ISNULL(posted_by, '') <> ''): the number
+-- as text, or the string.
+CREATE OR REPLACE FUNCTION isnull(integer, text) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1::text, $2)';
 CREATE OR REPLACE FUNCTION len(text) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS $$SELECT length(rtrim($1, ' '))$$;
 CREATE OR REPLACE FUNCTION datalength(text) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS 'SELECT octet_length($1)';
 CREATE OR REPLACE FUNCTION charindex(text, text, integer DEFAULT 1) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS $$

@@ -477,7 +477,10 @@ Err:
                CacheMode.ngTrans, _
                CacheMode.ngTransByCodeType, _
                CacheMode.ngTransBySelein, _
-               CacheMode.ngTransByStypeAndCodeType
+               CacheMode.ngTransByStypeAndCodeType, _
+               CacheMode.mmCacheModeTranCodeMstr0, CacheMode.mmCacheModeTranCodeMstr1, CacheMode.mmCacheModeTranCodeMstr2, _
+               CacheMode.mmCacheModeTranCodeMstr3, CacheMode.mmCacheModeTranCodeMstr4, CacheMode.mmCacheModeTranCodeMstr5, _
+               CacheMode.mmCacheModeTranCodeMstr6
 
             ' Unlike the provider and location branches, transaction-code modes do not reset
             ' where keys when the practice changes.

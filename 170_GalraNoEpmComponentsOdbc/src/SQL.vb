@@ -345,8 +345,10 @@ Public Enum TransTypeFormat
     TransTypeFormatString = mmFormatText
     mmTransTypeFormatText = mmFormatText
     mmTransFormatText = mmFormatText
-    mmTransFormatDateString = mmFormatText
-    mmTransDataTypeString = mmFormatText
+    ' 113's transaction save (MITAREXTransaction): a date written as a timestamp, and its string data type, whose
+    ' columns hold Y/N flags.
+    mmTransFormatDateString = 11302
+    mmTransDataTypeString = mmTransFormatBoolean
     mmTransDataTypeText = mmFormatText
     mmTransTypeVarChar = mmFormatText
     mmTransTypeChar = mmFormatText
@@ -395,7 +397,8 @@ Public Enum TransTypeFormat
     ftypTrailingSignNumeric = mmFormatInt
     ftypUnknownAutoRosterIDNumberGeneration = mmFormatInt
     mmTransTypeLogical = mmFormatInt
-    mmTransFormatBoolean = mmFormatInt
+    ' 113's transaction save: a flag written as Y or N.
+    mmTransFormatBoolean = 11301
     ' A number that is 0 when blank.
     mmTransTypeFormatNumZeroDefault = mmFormatNullToZero
     ' Decimal numbers.
@@ -447,7 +450,7 @@ Public Enum TransTypeFormat
     FormatDB_DateTime = MMFormatDateTime
     FormatDateTime = MMFormatDateTime
     iDateTime = MMFormatDateTime
-    mmTransDataTypeDateTime = MMFormatDateTime
+    mmTransDataTypeDateTime = mmTransFormatDateString
     TypeEncDateStamp = MMFormatDateTime
     mmTransTypeTS = mmFormatTimeStamp
     mmTransTypeTimeStamp = mmFormatTimeStamp

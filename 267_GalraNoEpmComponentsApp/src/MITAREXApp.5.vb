@@ -373,12 +373,7 @@ Public Enum CacheMode
 	ngTransByCodeType
 	ngTransBySelein
 	ngTransByStypeAndCodeType
-	AllActiveTeamCodes
-	AllContracts
-	AllTeamCodes
 	CachedReferringPhysicians
-	CommonTeamCodes
-	CommonTransmitTeamCodes
 	EntityAll
 	EntityEntity
 	EntityMaster
@@ -396,8 +391,6 @@ Public Enum CacheMode
 	PMLocation_Account
 	PMLocation_OrderLocations
 	PMLocation_Visit
-	PatientTeamCodes
-	PatientTransmitTeamCodesbyPriority
 	Practice
 	Tenant
 	' Other names the database layer uses for the modes above.
@@ -412,6 +405,13 @@ Public Enum CacheMode
 	RenderingProviders = mmCacheModeAttendingProviders0
 	CachedAttendingPhysicians = mmCacheModeAttendingProviders0
 	PMLocation_All = mmCacheModeLocations0
+	AllTeamCodes = mmCacheModeTranCodeMstr0
+	CommonTeamCodes = mmCacheModeTranCodeMstr1
+	PatientTeamCodes = mmCacheModeTranCodeMstr2
+	CommonTransmitTeamCodes = mmCacheModeTranCodeMstr3
+	PatientTransmitTeamCodesbyPriority = mmCacheModeTranCodeMstr4
+	AllContracts = mmCacheModeTranCodeMstr5
+	AllActiveTeamCodes = mmCacheModeTranCodeMstr6
 End Enum
 
 ''' <summary>

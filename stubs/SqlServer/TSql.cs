@@ -7,6 +7,7 @@
 // target type of CONVERT and CAST, the date part of DATEADD/DATEDIFF/DATEPART, EXEC proc, LIKE (without case).
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Text;
 
 namespace SqlServer
@@ -88,6 +89,70 @@ namespace SqlServer
             Top(t);
             NullColumns(t);
             CaseColumns(t);
+            return Join(t);
+        }
+
+        /// <summary>
+        /// SQL Server stores '' written into a whole-number column as 0; PostgreSQL refuses it. In "UPDATE t SET c = ''"
+        /// and "INSERT INTO t (c, ...) VALUES ('', ...)" a '' meant for a column that <paramref name="wholeNumbers"/>
+        /// names for the table (given the table's name) becomes 0.
+        /// </summary>
+        public static string BlankNumbers(string pg, Func<string, ICollection<string>> wholeNumbers)
+        {
+            if (pg == null || !pg.Contains("''"))
+                return pg;
+            List<Tok> t = Tokenize(pg);
+            int v = Next(t, 0);
+            bool update = v >= 0 && t[v].Is("UPDATE"), insert = v >= 0 && t[v].Is("INSERT");
+            int tbl = update ? Next(t, v + 1) : insert ? Next(t, Next(t, v + 1) + 1) : -1;
+            if (tbl < 0 || (insert && !t[Next(t, v + 1)].Is("INTO")) || (t[tbl].Kind != K.Word && t[tbl].Kind != K.QIdent))
+                return pg;
+            ICollection<string> numbers = wholeNumbers(t[tbl].Text.Trim('"'));
+            if (numbers == null || numbers.Count == 0)
+                return pg;
+            Func<int, bool> blank = i => i >= 0 && t[i].Kind == K.Str && t[i].Text == "''";
+            if (update)
+            {
+                int depth = 0;
+                for (int i = tbl + 1; i < t.Count; i++)
+                {
+                    if (t[i].Kind == K.LParen) depth++;
+                    else if (t[i].Kind == K.RParen) depth--;
+                    else if (depth == 0 && (t[i].Is("FROM") || t[i].Is("WHERE"))) break;
+                    int eq = Next(t, i + 1), val = eq < 0 ? -1 : Next(t, eq + 1);
+                    if (depth == 0 && t[i].Kind == K.Word && numbers.Contains(t[i].Text) && eq >= 0 && t[eq].Text == "=" && blank(val))
+                    {
+                        int before = Prev(t, i - 1);
+                        if (before >= 0 && (t[before].Is("SET") || t[before].Kind == K.Comma))
+                            t[val] = new Tok(K.Num, "0");
+                    }
+                }
+                return Join(t);
+            }
+            int open = Next(t, tbl + 1);
+            if (open < 0 || t[open].Kind != K.LParen)
+                return pg;
+            int close = Close(t, open);
+            var columns = new List<string>();
+            foreach (int c in new[] { open }.Concat(Commas(t, open, close)))
+                columns.Add(t[Next(t, c + 1)].Text.Trim('"'));
+            int values = Next(t, close + 1);
+            if (values < 0 || !t[values].Is("VALUES"))
+                return pg;
+            for (int row = Next(t, values + 1); row >= 0 && t[row].Kind == K.LParen; )
+            {
+                int end = Close(t, row);
+                var starts = new[] { row }.Concat(Commas(t, row, end)).ToList();
+                for (int n = 0; n < starts.Count && n < columns.Count; n++)
+                {
+                    int val = Next(t, starts[n] + 1);
+                    int after = Next(t, val + 1);
+                    if (blank(val) && (after == end || (after >= 0 && t[after].Kind == K.Comma)) && numbers.Contains(columns[n]))
+                        t[val] = new Tok(K.Num, "0");
+                }
+                int comma = Next(t, end + 1);
+                row = comma >= 0 && t[comma].Kind == K.Comma ? Next(t, comma + 1) : -1;
+            }
             return Join(t);
         }
 

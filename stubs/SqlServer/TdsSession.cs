@@ -868,7 +868,7 @@ namespace SqlServer
             {
                 throw Map(e);
             }
-            string pg = TSql.ToPostgreSql(stmt, SessionValue);
+            string pg = TSql.BlankNumbers(TSql.ToPostgreSql(stmt, SessionValue), WholeNumberColumns);
             string verb = FirstWord(pg);
             if (m_FmtOnly && verb != "SELECT")
             {
@@ -901,6 +901,22 @@ namespace SqlServer
                 bool count = !m_NoCount && cmd != 0 && affected >= 0;
                 m_W.Done(token, (ushort)(TdsWriter.DoneMore | (count ? TdsWriter.DoneCount : 0)), cmd, count ? affected : 0);
             }
+        }
+
+        /// <summary>The whole-number columns of a table (or of a temporary table of this session).</summary>
+        private ICollection<string> WholeNumberColumns(string table)
+        {
+            var names = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            using (var cmd = m_Db.CreateCommand())
+            {
+                cmd.CommandText = "SELECT column_name FROM information_schema.columns WHERE table_name = ? "
+                    + "AND data_type IN ('smallint', 'integer', 'bigint', 'real', 'double precision')";
+                cmd.Parameters.Add(new OdbcParameter { OdbcType = OdbcType.NVarChar, Value = table.ToLowerInvariant() });
+                using (OdbcDataReader r = cmd.ExecuteReader())
+                    while (r.Read())
+                        names.Add(r.GetString(0));
+            }
+            return names;
         }
 
         private static string FirstWord(string s)

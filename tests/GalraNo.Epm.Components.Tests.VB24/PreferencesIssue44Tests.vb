@@ -76,11 +76,11 @@ Public Class PreferencesIssue44Tests
 
     ' The card processors are listed from the enterprise's row (the first enabled, with its user name); enabling the
     ' second and pressing OK (and Yes to the question before card-processing changes) saves it, the first as it was.
-    ' The enterprise's numeric settings are set: the screen writes back what it shows.
+    ' The enterprise's numeric settings are unset, as on a new enterprise: the screen writes them back blank.
     <Fact>
     Public Sub CardProcessorsAreListedAndAnEnabledOneIsSaved()
         Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
-            s.Exec("UPDATE enterprise_prefs SET cc_process_ind = 'Y', cc_vendor_1_name = 'TransFirst', cc_vendor_2_name = 'Instamed', cc_vendor_1_ind = 'Y', cc_vendor_2_ind = 'N', cc_vendor_1_user_name = 'tf9553', cc_vendor_1_pwd = 'secret', lock_interval = 30, lookup_ud_demo_nbr = 1, ics_watermark_orientation = 1 WHERE enterprise_id = @p0", EnterpriseId)
+            s.Exec("UPDATE enterprise_prefs SET cc_process_ind = 'Y', cc_vendor_1_name = 'TransFirst', cc_vendor_2_name = 'Instamed', cc_vendor_1_ind = 'Y', cc_vendor_2_ind = 'N', cc_vendor_1_user_name = 'tf9553', cc_vendor_1_pwd = 'secret', lock_interval = NULL, lookup_ud_demo_nbr = NULL, ics_watermark_orientation = NULL WHERE enterprise_id = @p0", EnterpriseId)
             s.Open()
             Dim listed As String() = Nothing
             Dim eventError As Exception = Nothing
