@@ -201,7 +201,7 @@ Friend Enum eFormatType As Short
 End Enum
 
 Friend Enum FormatTypes As Short
-    AddPhone = TransTypeFormat.mmFormatPhoneWExt
+    AddPhone = TransTypeFormat.mmFormatPhone        ' one selected phone column (modPractice, modPharmacy)
     CityStZip = TransTypeFormat.mmFormatStateCityZipOriginal
     HiddenX = TransTypeFormat.mmFormatNotYBlank
     LNCFI = TransTypeFormat.mmFormatFullName

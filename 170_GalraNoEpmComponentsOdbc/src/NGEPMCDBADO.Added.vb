@@ -1,6 +1,7 @@
 ' Members of NGEPMCDBADO that its other files call and none declares, written from those callers:
 ' DBLoadArray (the INGEPMCDB select into a (column, row) string array, on the same SQL building and
-' statement path as DBLoadArrayDS, with the column formats that take several selected columns joined),
+' statement path as DBLoadArrayDS, with the column formats that take several selected columns joined and
+' each column's format applied),
 ' CheckCache (the master-cache loader that GetPref and LoadFromCache use), PracticePrefCache (the
 ' practice cache of a preference key) and RETURN_GOOD (DBTransText's success code, -1 like DBStartTrans).
 Imports GalraNo.Epm.Components.App
@@ -11,7 +12,8 @@ Partial Public Class NGEPMCDBADO
 
     ''' <summary>
     ''' Runs the select (or the stored procedure) that cTrans describes and returns its rows in
-    ''' asSQLData(column, row), both counted from 1; iNumCols and lNumRows give the bounds. With GenSQL
+    ''' asSQLData(column, row), both counted from 1, each column as its format shows it (FormatCol, as
+    ''' FormatBase formats a value read for view); iNumCols and lNumRows give the bounds. With GenSQL
     ''' set only cTrans.Sql is built. Returns -1 on success and 0 on a database error.
     ''' </summary>
     Public Function DBLoadArray(ByRef cTrans As MITAREXTransType, ByRef asSQLData(,) As String, ByRef iNumCols As Short, ByRef lNumRows As Integer, Optional ByRef abBinOut As Object = Nothing) As Short Implements INGEPMCDB.DBLoadArray
@@ -146,14 +148,19 @@ Partial Public Class NGEPMCDBADO
     ''' Selected columns that one column format takes together, as the callers select them: a name as first, middle
     ''' and last name (mmFormatFullName, mmFormatFirstLastName, mmFormatFullNameLFM), as last and first name
     ''' (mmFormatLastFirstName) or as first and last name (ngName), a time-zoned date or time as the value and its
-    ''' zone id (the ...TZ formats). FormatCol counts the columns of Columns, after the VarColumns.
+    ''' zone id (the ...TZ formats), an address line as city, state and zip (mmFormatStateCityZipOriginal) or as
+    ''' city, state, zip and country (mmFormatStateCityZip), a phone number and its extension (mmFormatPhoneWExt).
+    ''' FormatCol counts the columns of Columns, after the VarColumns.
     ''' </summary>
     Private Shared Function FormatSpan(ByVal eFormat As TransTypeFormat) As Short
         If eFormat = TransTypeFormat.ngName Then Return 2
         Select Case eFormat Mod 1000
-            Case TransTypeFormat.mmFormatFullName, TransTypeFormat.mmFormatFirstLastName, TransTypeFormat.mmFormatFullNameLFM
+            Case TransTypeFormat.mmFormatStateCityZip
+                Return 4
+            Case TransTypeFormat.mmFormatFullName, TransTypeFormat.mmFormatFirstLastName, TransTypeFormat.mmFormatFullNameLFM,
+                 TransTypeFormat.mmFormatStateCityZipOriginal
                 Return 3
-            Case TransTypeFormat.mmFormatLastFirstName, TransTypeFormat.mmFormatDateTimeDateTimeTZ, TransTypeFormat.mmFormatDateTimeDateTime2TZ,
+            Case TransTypeFormat.mmFormatLastFirstName, TransTypeFormat.mmFormatPhoneWExt, TransTypeFormat.mmFormatDateTimeDateTimeTZ, TransTypeFormat.mmFormatDateTimeDateTime2TZ,
                  TransTypeFormat.mmFormatDateTimeTimeTZ, TransTypeFormat.mmFormatDateTimeDateTimeSSTZ, TransTypeFormat.mmFormatDateTimeDateTime2SSTZ,
                  TransTypeFormat.mmFormatTimeChar4TZ, TransTypeFormat.mmFormatDateTimeShortDateTimeTZ, TransTypeFormat.mmFormatDateTimeShortDateTZ,
                  TransTypeFormat.mmFormatDateTimeShortDateMMDDYYTZ
@@ -193,8 +200,9 @@ Partial Public Class NGEPMCDBADO
 
     ''' <summary>
     ''' One row's columns with each multi-column format's columns joined into one: "First Middle Last" (or "First Last"),
-    ''' "Last, First Middle", "Last, First", and a time-zoned value as the value (the zone id is the reference the
-    ''' value was written in).
+    ''' "Last, First Middle", "Last, First", "City, ST Zip" (the country, where selected, is not shown), "Phone xExt",
+    ''' and a time-zoned value as the value (the zone id is the reference the value was written in); then each column
+    ''' past the VarColumns is formatted as FormatBase shows its format.
     ''' </summary>
     Private Shared Function JoinColumns(ByVal cTrans As MITAREXTransType, ByVal iVarCols As Short, ByVal asSelected() As String, ByVal iCols As Short) As String()
         Dim asRow(iCols) As String
@@ -202,7 +210,7 @@ Partial Public Class NGEPMCDBADO
         For iCol As Short = 1 To iCols
             Dim eFormat As TransTypeFormat = If(iCol > iVarCols, cTrans.FormatCol(iCol - iVarCols), TransTypeFormat.mmFormatText)
             Dim iSpan As Short = If(iCol > iVarCols, FormatSpan(eFormat), 1S)
-            Dim asPart(2) As String
+            Dim asPart(3) As String
             For i As Short = 0 To iSpan - 1S
                 asPart(i) = If(iSel + i < asSelected.Length, Trim(asSelected(iSel + i)), String.Empty)
             Next i
@@ -213,10 +221,17 @@ Partial Public Class NGEPMCDBADO
                     asRow(iCol) = Trim(asPart(2) & ", " & Trim(asPart(0) & " " & asPart(1)))
                 Case TransTypeFormat.mmFormatLastFirstName
                     asRow(iCol) = Trim(asPart(0) & ", " & asPart(1))
+                Case TransTypeFormat.mmFormatStateCityZip, TransTypeFormat.mmFormatStateCityZipOriginal
+                    asRow(iCol) = Trim(asPart(0) & ", " & Trim(asPart(1) & " " & asPart(2)))
+                    If asRow(iCol).StartsWith(",") Then asRow(iCol) = Trim(asRow(iCol).Substring(1))
+                    If asRow(iCol).EndsWith(",") Then asRow(iCol) = Trim(asRow(iCol).TrimEnd(","c))
+                Case TransTypeFormat.mmFormatPhoneWExt
+                    asRow(iCol) = If(asPart(1) = String.Empty, asPart(0), asPart(0) & " x" & asPart(1))
                 Case Else
                     asRow(iCol) = If(iSpan = 1, asSelected(iSel), asPart(0))
             End Select
             If iSpan > 1 AndAlso asRow(iCol) = "," Then asRow(iCol) = String.Empty
+            If iCol > iVarCols AndAlso eFormat Mod 1000 <> 0 Then asRow(iCol) = FormatBase(asRow(iCol), eFormat, True)
             iSel += iSpan
         Next iCol
         Return asRow

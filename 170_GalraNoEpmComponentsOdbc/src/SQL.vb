@@ -545,9 +545,10 @@ Public Enum TransTypeFormat
     [Date] = mmFormatDateChar8
     FormatMMDDYYYY = mmFormatDateChar8
     PhoneNumber = mmFormatPhone
-    ' Another version's names (082 Sql.General); eTT_TimeDate has no source for its number (unique).
+    ' Another version's names (082 Sql.General); eTT_TimeDate has no source for its number (unique);
+    ' eTT_CityStateZip is the city, state and zip format of three columns, as 082's bad address selects them.
     eTT_DateTime = MMFormatDateTime
-    eTT_CityStateZip = mmFormatStateCityZip
+    eTT_CityStateZip = mmFormatStateCityZipOriginal
     eTT_TimeDate = 8445
     ' The CMN dialog (205) adds it to the patient and insured name columns; no member above stands
     ' for it. A new value: only its uniqueness matters (FormatCol keeps a Short).

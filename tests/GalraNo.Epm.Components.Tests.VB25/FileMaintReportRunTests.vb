@@ -30,7 +30,7 @@ Public Class FileMaintReportRunTests
         Assert.False(report.FilterShown)
         Assert.Contains("Occurrence Codes", report.Header)
         Assert.Equal({"Hid", "Occurrence Codes", "Code"}, report.Columns.ToArray())
-        Assert.Equal({"N|Alpha|B1", "Y|Beta|A1"}, report.Rows.Select(Function(r) String.Join("|", r)).ToArray())
+        Assert.Equal({"|Alpha|B1", "Y|Beta|A1"}, report.Rows.Select(Function(r) String.Join("|", r)).ToArray())
     End Sub
 
 End Class

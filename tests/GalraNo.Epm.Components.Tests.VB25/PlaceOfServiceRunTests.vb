@@ -44,7 +44,7 @@ Public Class PlaceOfServiceRunTests
         Assert.Empty(report.Messages)
         Assert.Contains("Place Of Service Master", report.Header)
         Assert.DoesNotContain("Elec Ovrd", report.Columns)
-        Assert.Equal({"Clinic Places|Clinic 9472|Q2||Y", "|Office 9472|Q1|11|N", "Home Places|Office 9472|Q1||N"},
+        Assert.Equal({"Clinic Places|Clinic 9472|Q2||Y", "|Office 9472|Q1|11|", "Home Places|Office 9472|Q1||"},
                      report.Rows.Select(Function(r) String.Join("|", r.Take(5))).ToArray())
     End Sub
 

@@ -22,7 +22,8 @@ Public Class AuthorizationTests
 
     ' Adding an authorisation for the patient's insurance as the insurance screens open the maintenance (180's
     ' MITAREXAuthorizations with the session's objects): the dates and number of encounters entered are saved with
-    ' the code (dates as the EPM keeps them, yyyymmdd), and the authorisation listing of that insurance shows it.
+    ' the code (dates as the EPM keeps them, yyyymmdd), and the authorisation listing of that insurance shows it
+    ' with its dates formatted.
     <Fact>
     Public Sub NewAuthorisationIsSavedAndListed()
         Using s As New EpmSession("9363")
@@ -55,7 +56,7 @@ Public Class AuthorizationTests
                         listed = CObj(UiDriver.Find(Of Control)(form, "lstListing")).List(0)
                         form.Close()
                     End Sub)
-                Assert.StartsWith(vbTab & "20300101" & vbTab & "20301231" & vbTab & "A100", listed.Substring(listed.IndexOf(vbTab)))
+                Assert.StartsWith(vbTab & "01/01/2030" & vbTab & "12/31/2030" & vbTab & "A100", listed.Substring(listed.IndexOf(vbTab)))
             Finally
                 s.Exec("DELETE FROM authorizations WHERE person_payer_id = @p0", personPayer)
                 s.Exec("DELETE FROM person_payer WHERE person_payer_id = @p0", personPayer)
