@@ -352,3 +352,74 @@ ALTER TABLE claims ADD COLUMN IF NOT EXISTS person_payer_id uuid;
 
 -- 082's eligibility/referral report (modEligRef): a transaction's results text.
 ALTER TABLE elig_ref_transactions ADD COLUMN IF NOT EXISTS results text;
+
+-- 219's wait list listing (modWaitlist): the comments beside a person's day phone and e-mail address.
+ALTER TABLE person ADD COLUMN IF NOT EXISTS day_phone_comment varchar(60);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS email_address_comment varchar(60);
+
+-- 029's UB-92 payer/location listing (modUB92PayerLoc): a location's subgroupings and the taxonomy codes a payer's
+-- location settings name.
+ALTER TABLE location_mstr ADD COLUMN IF NOT EXISTS location_subgrouping1_id uuid;
+ALTER TABLE location_mstr ADD COLUMN IF NOT EXISTS location_subgrouping2_id uuid;
+CREATE TABLE IF NOT EXISTS taxonomy_mstr (
+    taxonomy_id uuid NOT NULL,
+    taxonomy_code varchar(10),
+    taxonomy_desc varchar(140)
+);
+
+-- 243's collection list (modCollectionList) and the listings that copy a person's UDS demographics: the person's
+-- UDS, ethnicity, community and dental provider fields, typed as the reports' work tables take them.
+ALTER TABLE person ADD COLUMN IF NOT EXISTS community_code_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS ethnicity_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS primary_dental_prov_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_blood_quantum_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_consent_to_treat_date varchar(8);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_consent_to_treat_ind varchar(1);
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_decendancy_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_homeless_status_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_ihs_elig_status_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_language_barrier_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_migrant_worker_status_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_primary_med_coverage_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_pub_hsng_pri_care_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_school_hlth_ctr_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_tribal_affiliation_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_tribal_class_id uuid;
+ALTER TABLE person ADD COLUMN IF NOT EXISTS uds_veteran_status varchar(1);
+
+-- 243's account summary (modAcctSum): an account's statement, letter and invoice settings and dates, its site and who
+-- made and changed it; an account budget's last letter and total.
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS print_stmt_ind varchar(1);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS print_invoice_ind varchar(1);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS last_stmt_date varchar(8);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS last_letter_date varchar(8);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS last_invoice_date varchar(8);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS next_stmt_date varchar(8);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS next_invoice_date varchar(8);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS last_self_pay_date varchar(8);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS force_stmt_ind varchar(1);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS suppress_dunning_msg_ind varchar(1);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS last_print_stmt_date varchar(8);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS site_id varchar(3);
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS created_by int;
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS create_timestamp timestamp;
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS modified_by int;
+ALTER TABLE accounts ADD COLUMN IF NOT EXISTS modify_timestamp timestamp;
+ALTER TABLE accounts_budget ADD COLUMN IF NOT EXISTS budget_last_letter_date varchar(8);
+ALTER TABLE accounts_budget ADD COLUMN IF NOT EXISTS budget_total_amt numeric(19,2);
+
+-- 082's referral and authorization listings (modReferrals, modAuthorizations): the case an appointment belongs to and
+-- an authorized procedure range's maximum amount.
+ALTER TABLE appointments ADD COLUMN IF NOT EXISTS casemgt_case_id uuid;
+ALTER TABLE auth_cpt4 ADD COLUMN IF NOT EXISTS max_amt numeric(19,2);
+
+-- The practice's Advisor inclusion of patient-responsible COBs (267's mmAdvPatientRespCodeInd, practice_misc's
+-- adv_patient_resp_code) is a flag the EPM reads as a Boolean (243's encounters listing): a bit, 0 until set.
+ALTER TABLE practice_misc ALTER COLUMN adv_patient_resp_code DROP DEFAULT;
+ALTER TABLE practice_misc ALTER COLUMN adv_patient_resp_code TYPE int USING CASE WHEN adv_patient_resp_code::text IN ('Y', '1') THEN 1 ELSE 0 END;
+ALTER TABLE practice_misc ALTER COLUMN adv_patient_resp_code SET DEFAULT 0;
+
+-- 082's data maintenance report (modDataIntegNonHist): a claim request's status ('A' accepted); the eligibility and
+-- referral transactions' last changer (modEligReferral).
+ALTER TABLE claim_requests ADD COLUMN IF NOT EXISTS status varchar(1);
+ALTER TABLE elig_ref_transactions ADD COLUMN IF NOT EXISTS modified_by int;

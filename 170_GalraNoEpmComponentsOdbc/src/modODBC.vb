@@ -627,8 +627,8 @@ Module modODBC
                     Err.Raise(-2147221504, "NGEPMODBC::modODBC", "Internal coding error." & vbCrLf & "This format is no longer supported.")
                 End If
 
-            Case TransTypeFormat.mmFormatDateChar8                          'ccyy-mm-dd to mm/dd/ccyy
-                sItem = Mid(sTemp, 6, 2) & "/" & Mid(sTemp, 9, 2) & "/" & Mid(sTemp, 1, 4)
+            Case TransTypeFormat.mmFormatDateChar8                          'ccyymmdd to mm/dd/ccyy
+                sItem = Mid(sTemp, 5, 2) & "/" & Mid(sTemp, 7, 2) & "/" & Mid(sTemp, 1, 4)
                 If Trim(sItem) = "//" Then sItem = Nothing
 
             Case TransTypeFormat.mmFormatTimeChar4
