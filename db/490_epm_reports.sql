@@ -423,3 +423,16 @@ ALTER TABLE practice_misc ALTER COLUMN adv_patient_resp_code SET DEFAULT 0;
 -- referral transactions' last changer (modEligReferral).
 ALTER TABLE claim_requests ADD COLUMN IF NOT EXISTS status varchar(1);
 ALTER TABLE elig_ref_transactions ADD COLUMN IF NOT EXISTS modified_by int;
+
+-- 243's collection list (modColFup): the tasks linked to an encounter and a task's expiration date.
+CREATE TABLE IF NOT EXISTS task_encounter_xref (
+    practice_id varchar(4) NOT NULL,
+    task_id varchar(36) NOT NULL,
+    person_id uuid,
+    encounter_id uuid,
+    enc_nbr numeric(12),
+    claim_edit_id uuid,
+    claim_payer_id uuid,
+    rsn_code_resp_payer varchar(1)
+);
+ALTER TABLE task_mstr ADD COLUMN IF NOT EXISTS expiration_date varchar(8);

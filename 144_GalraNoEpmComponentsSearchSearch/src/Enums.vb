@@ -191,7 +191,8 @@ Public Enum AddRemoveSearchMode
     ngRaceOrderSelection = 507
     ' Names the insurance screens (060 Insurance) use; no member above stands for them.
     ngEncounterBasedInsurance = 9801
-    ' Another version's names (229 ReportsFilter).
+    ' Another version's names (229 ReportsFilter); the list tabs of resources, rendering providers and payers take the
+    ' report modes of those lists.
     Provider_SubGroups_1 = ngProviderSubgrouping1
     Provider_SubGroups_2 = ngProviderSubgrouping2
     PayerSubGroups1 = ngPayerSubgrouping1
@@ -222,7 +223,7 @@ Public Enum AddRemoveSearchMode
     Discount_Schedule = 9914
     Facility = ngResources
     FacilityGroup = 9916
-    FacilityGroupType = 9917
+    FacilityGroupType = ngRptRendering
     FinancialContract = 9918
     Financial_Account_User = 9919
     GR_Contract = 9920
@@ -240,7 +241,7 @@ Public Enum AddRemoveSearchMode
     Health_Plan_Label = 9932
     Hospital_Date_Delay = 9933
     HumanPayer = 9934
-    HumanPayer_Contract = 9935
+    HumanPayer_Contract = ngRptPayers
     Location_Lock = 9936
     Location_User = 9937
     Net_Revenue_Contract = 9938

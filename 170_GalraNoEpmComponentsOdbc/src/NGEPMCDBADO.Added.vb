@@ -149,18 +149,19 @@ Partial Public Class NGEPMCDBADO
     ''' and last name (mmFormatFullName, mmFormatFirstLastName, mmFormatFullNameLFM), as last and first name
     ''' (mmFormatLastFirstName) or as first and last name (ngName), a time-zoned date or time as the value and its
     ''' zone id (the ...TZ formats), an address line as city, state and zip (mmFormatStateCityZipOriginal) or as
-    ''' city, state, zip and country (mmFormatStateCityZip), a phone number and its extension (mmFormatPhoneWExt).
-    ''' FormatCol counts the columns of Columns, after the VarColumns.
+    ''' city, state, zip and country (mmFormatStateCityZip, mmFormatCityStateZipCountry), a zip and its country
+    ''' (mmFormatZipCountry), a phone number and its extension (mmFormatPhoneWExt). FormatCol counts the columns of
+    ''' Columns, after the VarColumns.
     ''' </summary>
     Private Shared Function FormatSpan(ByVal eFormat As TransTypeFormat) As Short
         If eFormat = TransTypeFormat.ngName Then Return 2
         Select Case eFormat Mod 1000
-            Case TransTypeFormat.mmFormatStateCityZip
+            Case TransTypeFormat.mmFormatStateCityZip, TransTypeFormat.mmFormatCityStateZipCountry
                 Return 4
             Case TransTypeFormat.mmFormatFullName, TransTypeFormat.mmFormatFirstLastName, TransTypeFormat.mmFormatFullNameLFM,
                  TransTypeFormat.mmFormatStateCityZipOriginal
                 Return 3
-            Case TransTypeFormat.mmFormatLastFirstName, TransTypeFormat.mmFormatPhoneWExt, TransTypeFormat.mmFormatDateTimeDateTimeTZ, TransTypeFormat.mmFormatDateTimeDateTime2TZ,
+            Case TransTypeFormat.mmFormatLastFirstName, TransTypeFormat.mmFormatPhoneWExt, TransTypeFormat.mmFormatZipCountry, TransTypeFormat.mmFormatDateTimeDateTimeTZ, TransTypeFormat.mmFormatDateTimeDateTime2TZ,
                  TransTypeFormat.mmFormatDateTimeTimeTZ, TransTypeFormat.mmFormatDateTimeDateTimeSSTZ, TransTypeFormat.mmFormatDateTimeDateTime2SSTZ,
                  TransTypeFormat.mmFormatTimeChar4TZ, TransTypeFormat.mmFormatDateTimeShortDateTimeTZ, TransTypeFormat.mmFormatDateTimeShortDateTZ,
                  TransTypeFormat.mmFormatDateTimeShortDateMMDDYYTZ
@@ -200,7 +201,7 @@ Partial Public Class NGEPMCDBADO
 
     ''' <summary>
     ''' One row's columns with each multi-column format's columns joined into one: "First Middle Last" (or "First Last"),
-    ''' "Last, First Middle", "Last, First", "City, ST Zip" (the country, where selected, is not shown), "Phone xExt",
+    ''' "Last, First Middle", "Last, First", "City, ST Zip" and a zip (the country, where selected, is not shown), "Phone xExt",
     ''' and a time-zoned value as the value (the zone id is the reference the value was written in); then each column
     ''' past the VarColumns is formatted as FormatBase shows its format.
     ''' </summary>
@@ -221,7 +222,7 @@ Partial Public Class NGEPMCDBADO
                     asRow(iCol) = Trim(asPart(2) & ", " & Trim(asPart(0) & " " & asPart(1)))
                 Case TransTypeFormat.mmFormatLastFirstName
                     asRow(iCol) = Trim(asPart(0) & ", " & asPart(1))
-                Case TransTypeFormat.mmFormatStateCityZip, TransTypeFormat.mmFormatStateCityZipOriginal
+                Case TransTypeFormat.mmFormatStateCityZip, TransTypeFormat.mmFormatStateCityZipOriginal, TransTypeFormat.mmFormatCityStateZipCountry
                     asRow(iCol) = Trim(asPart(0) & ", " & Trim(asPart(1) & " " & asPart(2)))
                     If asRow(iCol).StartsWith(",") Then asRow(iCol) = Trim(asRow(iCol).Substring(1))
                     If asRow(iCol).EndsWith(",") Then asRow(iCol) = Trim(asRow(iCol).TrimEnd(","c))

@@ -58,7 +58,7 @@ Public Class EncounterPayerTests
                         chosen = CObj(UiDriver.Find(Of Control)(form, "lstPayers")).TextMatrix(0, 2, Nothing)
                         UiDriver.Find(Of Button)(form, "cmdOk").PerformClick()
                     End Sub)
-                Assert.StartsWith("Test Health Plan" & vbTab & "19700101" & vbTab & "POL1", available)
+                Assert.StartsWith("Test Health Plan" & vbTab & "01/01/1970" & vbTab & "POL1", available)
                 Assert.Equal(personPayer, chosen)
                 Assert.Equal("3011", oPayer.Status)
                 Assert.Equal(payer & " 1 " & person, s.Value("SELECT payer_id || ' ' || cob || ' ' || insured_person_id FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounter, personPayer))

@@ -59,7 +59,7 @@ Public Class ClaimProfilesIssue46Tests
     End Sub
 
     ' Remittance profiles: the practice's remittance libraries with their settings; "Use CAS Ind Equals Y" on the custom
-    ' filter tab leaves the one that uses the adjustment codes.
+    ' filter tab leaves the one that uses the adjustment codes (its check box columns show Y or nothing).
     <Fact>
     Public Sub RemittanceProfilesNarrowedByAColumnsOwnFilter()
         Dim report = RunReport(AddressOf modReportListings.MMRptRemittanceProfile, Sub(filter) ColumnFilter(filter, "Use CAS Ind", "Equals", "Y"))
@@ -67,7 +67,7 @@ Public Class ClaimProfilesIssue46Tests
         Assert.Contains("Remittance Profiles Listing", report.Header)
         Assert.Equal({"Remit CAS"}, report.Column("Name"))
         Assert.Equal({"Y"}, report.Column("Use CAS Ind"))
-        Assert.Equal({"N"}, report.Column("On The Fly Ind"))
+        Assert.Equal({""}, report.Column("On The Fly Ind"))
     End Sub
 
     ' Eligibility profiles: the practice's eligibility library with its request settings.

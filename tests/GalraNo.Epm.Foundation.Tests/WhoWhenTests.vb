@@ -2,7 +2,7 @@ Imports GalraNo.Epm.Components.Odbc
 Imports GalraNo.Epm.Components.WhoWhen
 
 ' 059's who/when box as the chart detail (094) opens it for its patient row: the users who made and last changed the row,
-' by name, and when.
+' by name, and when (as its time-zone date-time format shows it).
 Public Class WhoWhenTests
 
     <Fact>
@@ -30,9 +30,9 @@ Public Class WhoWhenTests
                                  form.Close()
                              End Sub)
                 Assert.Equal("Maker, Mona", labels(0))
-                Assert.StartsWith("2024/03/01 09:15", labels(1))
+                Assert.StartsWith("03/01/2024 9:15 A", labels(1))
                 Assert.Equal("Changer, Carl", labels(2))
-                Assert.StartsWith("2024/04/02 16:40", labels(3))
+                Assert.StartsWith("04/02/2024 4:40 P", labels(3))
             Finally
                 session.Exec("DELETE FROM patient WHERE person_id = @p0::uuid", person)
                 session.Exec("DELETE FROM user_mstr WHERE user_id IN (93507, 93508)")
