@@ -436,3 +436,9 @@ CREATE TABLE IF NOT EXISTS task_encounter_xref (
     rsn_code_resp_payer varchar(1)
 );
 ALTER TABLE task_mstr ADD COLUMN IF NOT EXISTS expiration_date varchar(8);
+
+-- 082's person employer listing (modPersonEmployer): who linked a person to an employer and when.
+ALTER TABLE person_employers ADD COLUMN IF NOT EXISTS created_by int;
+ALTER TABLE person_employers ADD COLUMN IF NOT EXISTS create_timestamp timestamp;
+ALTER TABLE person_employers ADD COLUMN IF NOT EXISTS modified_by int;
+ALTER TABLE person_employers ADD COLUMN IF NOT EXISTS modify_timestamp timestamp;
