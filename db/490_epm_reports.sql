@@ -442,3 +442,26 @@ ALTER TABLE person_employers ADD COLUMN IF NOT EXISTS created_by int;
 ALTER TABLE person_employers ADD COLUMN IF NOT EXISTS create_timestamp timestamp;
 ALTER TABLE person_employers ADD COLUMN IF NOT EXISTS modified_by int;
 ALTER TABLE person_employers ADD COLUMN IF NOT EXISTS modify_timestamp timestamp;
+
+-- An account's number is a number in the EPM (the reports' work tables take it as numeric and their filters compare it
+-- with number ranges; 243's account summary copies it into one): numeric(12), as bad_address holds it.
+ALTER TABLE accounts ALTER COLUMN acct_nbr TYPE numeric(12) USING nullif(trim(acct_nbr::text), '')::numeric;
+
+-- 243's account summary (modAcctSum): the tasks linked to an account.
+CREATE TABLE IF NOT EXISTS task_account_xref (
+    practice_id varchar(4) NOT NULL,
+    task_id varchar(36) NOT NULL,
+    acct_id uuid
+);
+
+-- 243's account summary (modAcctSum): the poverty guideline grid (an income per family size row and category column)
+-- and its categories, which a guarantor's family income is placed in.
+CREATE TABLE IF NOT EXISTS patient_poverty_detail (
+    patient_pov_row int NOT NULL,
+    patient_pov_col int NOT NULL,
+    patient_pov_data numeric(19,2)
+);
+CREATE TABLE IF NOT EXISTS patient_poverty_det_cat (
+    patient_pov_col int NOT NULL,
+    patient_pov_cat varchar(40)
+);

@@ -6,8 +6,9 @@ Imports GalraNo.Epm.Shared
 ' collection list's follow-up encounters of its follow-up date range, of the rendering provider picked on its tab (144's
 ' report search) and of a column's own filter, each in its columns (the rendering provider's name, the day phone with
 ' its extension and the zip beside its country joined by the EPM database object, 170); its encounter statuses are a
-' required filter, whose emptiness the filter screen refuses with its own message. The encounters listing reads the
-' practice's Advisor patient-responsible flag as a Boolean.
+' required filter, whose emptiness the filter screen refuses with its own message. The account summary's accounts
+' narrowed by a column's own filter. The encounters listing reads the practice's Advisor patient-responsible flag as a
+' Boolean.
 Public Class FinancialReportsIssue46bTests
     Implements IDisposable
 
@@ -35,7 +36,7 @@ Public Class FinancialReportsIssue46bTests
     End Sub
 
     Private Sub Clean()
-        For Each table In {"charges", "patient_encounter", "patient", "person"}
+        For Each table In {"charges", "patient_encounter", "accounts", "patient", "person"}
             Exec("DELETE FROM " & table & " WHERE practice_id = @p0", Practice)
         Next
         Exec("DELETE FROM provider_mstr WHERE provider_id IN (@p0, @p1)", Gamma, Delta)
@@ -114,6 +115,33 @@ Public Class FinancialReportsIssue46bTests
         Assert.Equal("2175551234 x12", row(report.Columns.IndexOf("Day Phone")))
         Assert.Equal("62701", row(report.Columns.IndexOf("Zip")))
         Assert.Equal("03/10/2025", row(report.Columns.IndexOf("Fup Dt")))
+    End Sub
+
+    ' Account summary: the practice's accounts with their guarantor's address and day phone and the balances of their
+    ' encounters' charges; "Per Nbr Equals 949501" leaves Cora's account and its statement counter.
+    <Fact>
+    Public Sub AccountSummaryNarrowedByAColumnsOwnFilter()
+        Exec("INSERT INTO person (enterprise_id, practice_id, person_id, person_nbr, last_name, first_name) VALUES (@p0, @p1, 'c2222222-0000-0000-0000-000000009495', '949502', 'Hale', 'Hal')", Enterprise, Practice)
+        For Each acct In {New Object() {"1", 2}, New Object() {"2", 5}}
+            Dim n = CStr(acct(0))
+            Exec("INSERT INTO accounts (acct_id, guar_id, practice_id, guar_type, acct_nbr, statement_counter) VALUES (@p0, @p1, @p2, 'P', @p3, @p4)",
+                 "d" & New String(n(0), 7) & "-0000-0000-0000-000000009495", "C" & New String(n(0), 7) & "-0000-0000-0000-000000009495", Practice, 949500 + CInt(n), acct(1))
+            Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, guar_id, guar_type, billable_ind) VALUES (@p0, @p1, @p2, 'B', @p3, @p4, 'P', 'Y')",
+                 New Guid("e" & New String(n(0), 6) & "9-0000-0000-0000-000000009495"), Practice, 949590 + CInt(n), New Guid("c" & New String(n(0), 7) & "-0000-0000-0000-000000009495"), "C" & New String(n(0), 7) & "-0000-0000-0000-000000009495")
+            Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, amt, cob1_amt, pat_amt, status) VALUES (@p0, @p1, @p2, 'V', @p3, 100, 60, 40, 'U')",
+                 New Guid("f" & New String(n(0), 6) & "9-0000-0000-0000-000000009495"), Practice, New Guid("e" & New String(n(0), 6) & "9-0000-0000-0000-000000009495"), New Guid("c" & New String(n(0), 7) & "-0000-0000-0000-000000009495"))
+        Next
+        Dim report = RunReport(AddressOf modReportListings.MMRptAccountSummary,
+                               Sub(filter)
+                                   AllColumns(filter)
+                                   ColumnFilter(filter, "Per Nbr", "Equals", "949501")
+                               End Sub)
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Per Nbr")) <> "")
+        Assert.Equal("Collect, Cora", row(report.Columns.IndexOf("Guar Name")))
+        Assert.Equal("2175551234 x12", row(report.Columns.IndexOf("Day Phone")))
+        Assert.Equal("$100.00", row(report.Columns.IndexOf("Acct Bal")))
+        Assert.Equal("2", row(report.Columns.IndexOf("Stmt Counter")))
     End Sub
 
     ' Collection list: with no encounter status ticked the filter screen keeps the report from running and says why.
