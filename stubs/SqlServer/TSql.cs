@@ -740,6 +740,13 @@ namespace SqlServer
                 x = Next(t, x + 1);
             if (tbl < 0 || x < 0 || x >= end || !string.Equals(t[x].Text.Trim('"'), alias, StringComparison.OrdinalIgnoreCase))
             {
+                if (tbl >= 0 && string.Equals(t[tbl].Text.Trim('"'), alias, StringComparison.OrdinalIgnoreCase))
+                {
+                    // The target by its name is the FROM's first table (with an alias of its own or none).
+                    bool named = x >= 0 && x < end && (t[x].Kind == K.Word || t[x].Kind == K.QIdent) && !s_JoinWords.Contains(t[x].Text);
+                    SelfJoin(t, a, set, from, where, t[tbl].Text, named ? t[x].Text : t[tbl].Text);
+                    return;
+                }
                 // The FROM names other tables: the target keeps its place, and SET's columns lose its name.
                 SetColumnsLose(t, set, from, alias);
                 return;
@@ -754,8 +761,12 @@ namespace SqlServer
                 List<Tok> r = Tokenize(rest);
                 int j = Next(r, 0);
                 if (j >= 0 && r[j].Is("INNER")) j = Next(r, j + 1);
-                if (j < 0 || !r[j].Is("JOIN"))
+                if (j < 0 || !r[j].Is("JOIN") || r.FindAll(k => k.Is("JOIN")).Count > 1)
+                {
+                    // An outer join or more than one join: the FROM stays as written, joined to the target by row.
+                    SelfJoin(t, a, set, from, where, table, t[a].Text);
                     return;
+                }
                 int on = -1;
                 for (int i = j; i < r.Count; i++)
                     if (r[i].Is("ON")) { on = i; break; }
@@ -774,6 +785,27 @@ namespace SqlServer
                 tail = whereText.Length > 0 ? " WHERE " + whereText : string.Empty;
             t.Clear();
             t.AddRange(Tokenize(head + tail));
+        }
+
+        private static readonly HashSet<string> s_JoinWords = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
+        {
+            "LEFT", "RIGHT", "INNER", "OUTER", "FULL", "CROSS", "JOIN", "ON", "WHERE"
+        };
+
+        /// <summary>
+        /// "UPDATE x SET ... FROM t [x] JOIN ... WHERE w" whose FROM holds the target itself: "UPDATE t _u SET ... FROM
+        /// (as written) WHERE _u.ctid = x.ctid [AND (w)]", the FROM's row of the target being the row updated.
+        /// </summary>
+        private static void SelfJoin(List<Tok> t, int a, int set, int from, int where, string table, string row)
+        {
+            SetColumnsLose(t, set, from, t[a].Text.Trim('"'));
+            SetColumnsLose(t, set, from, row.Trim('"'));
+            int end = where < 0 ? t.Count : where;
+            string whereText = where < 0 ? string.Empty : Text(t, where + 1, t.Count);
+            string text = "UPDATE " + table + " _u " + Text(t, set, from).TrimEnd() + " " + Text(t, from, end).TrimEnd()
+                + " WHERE _u.ctid = " + row + ".ctid" + (whereText.Length > 0 ? " AND (" + whereText + ")" : string.Empty);
+            t.Clear();
+            t.AddRange(Tokenize(text));
         }
 
         /// <summary>SET x.col = ... (between SET and <paramref name="end"/>) loses the target's name or alias x.</summary>
