@@ -55,6 +55,9 @@ Public Class ClaimStatusTests
         m_Misc.PracticeID = Practice
         m_Misc.User = "92270"
         m_ODBC.MMMisc = m_Misc
+        ' The process reads the code tables again only once 120 seconds have passed since it last looked (another
+        ' class's session may have read them before this one's codes were written): that time has passed.
+        GetType(GalraNo.Epm.Components.Odbc.NGEPMCDBADO).GetField("mlCTTimer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, 0)
         Assert.Equal(-1S, m_ODBC.DBInitEnvironment())
     End Sub
 
