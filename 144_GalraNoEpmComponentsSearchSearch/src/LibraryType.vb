@@ -14,15 +14,15 @@ Public Enum LibraryType
     ngLibProviderSpecialty = 9
     ngLibRemitProfile = 10
     ngSIMPricingTemplate = 11
-    ' Another version's names (229 ReportsFilter).
-    AccountLibrary = 9901
-    CDMLibrary = 9902
-    FinancialClassLibrary = 9903
-    LocationLibrary = 9904
-    MedicalRecordLibrary = 9905
-    PayerContractLibrary = 9906
-    ProviderLibrary = 9907
-    SubAccountLibrary = 9908
-    TransportLibrary = 9909
-    payerlibrary = 9910
+    ' Another version's names (229 ReportsFilter): the library of the tab type (134's ReportTempTbls) that sets each.
+    AccountLibrary = ngLibSIM
+    CDMLibrary = ngLibRemitProfile
+    FinancialClassLibrary = ngLibClaimEdit
+    LocationLibrary = ngSIMPricingTemplate
+    MedicalRecordLibrary = ngLibClaimPrint
+    PayerContractLibrary = ngLibTOS
+    ProviderLibrary = ngLibPOS
+    SubAccountLibrary = ngLibDiag
+    TransportLibrary = ngLibSubmitterProf
+    payerlibrary = ngLibReason
 End Enum
