@@ -102,7 +102,7 @@ Friend Module modPatientStatus
 				", modify_timestamp" &
 				", note) "
 		lcStr = lcStr & "SELECT " &
-				"practice_id" &
+				"p.practice_id" &
 				", patient_status_id" &
 				", description" &
 				", appt_sched_opt" &
