@@ -317,9 +317,13 @@ Partial Public Class MITAREXReportMisc
 				ReDim ObjectsArray(1)
 				ObjectsArray(1) = New MITAREXTransTSType
 				ObjectsArray(1).Sql = mcODBC.CreateIndexConversion(True, True) & " XPK" & sName & " ON " & sName & "(category_id)"
-			' Library, all-libraries and numeric reason code types all use a required library_id
-			' column.
-			Case ListItemType.dbReportLibrary, ListItemType.dbReportAllLibraries, ListItemType.dbReportReasonCodeNumeric
+			' Library, all-libraries, the list tabs' library types and numeric reason code types all use a
+			' required library_id column.
+			Case ListItemType.dbReportLibrary, ListItemType.dbReportAllLibraries, ListItemType.dbReportReasonCodeNumeric,
+				ReportTempTbls.mmSimLibTempTbl, ReportTempTbls.mmDiagLibTempTbl, ReportTempTbls.mmReasonCodeLibTempTbl,
+				ReportTempTbls.mmPOSLibTempTbl, ReportTempTbls.mmTOSLibTempTbl, ReportTempTbls.mmClaimEditLibTempTbl,
+				ReportTempTbls.mmSubmitterProfileLibTempTbl, ReportTempTbls.mmClaimPrintingLibTempTbl,
+				ReportTempTbls.mmRemitProfileTempTbl, ReportTempTbls.mmSimPriceTemplateLibTempTbl
 				ObjectsArray(1).Sql = mcODBC.CreateTempTableConversion(sName, Nothing) & " (library_id uniqueidentifier not null)" & mcODBC.CreateTempTableOnCommitPreserveRows()
 				ReturnValue = mcMisc.Process(mcODBC.DBExecManyTS(ObjectsArray, False, False))
 				If mcODBC IsNot Nothing AndAlso mcODBCRS IsNot Nothing AndAlso mcODBC.DBServer <> mcODBCRS.DBServer AndAlso mcODBCRS.DBName <> vbNullString Then

@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Shared
 
 ' A list tab of the filter screen (229) opens 144's search screen in the mode of its list (issue 46): an item picked
-' there narrows the report's rows in the designer (010), from 129's listings: the UB payer/location listing by a
-' financial class.
+' there narrows the report's rows in the designer (010), from 129's listings. The UB payer/location listing by a
+' financial class (a list mode) and the claim edit listing by a claim edit library (the library mode and its type).
 Public Class ListTabsIssue46Tests
     Implements IDisposable
 
@@ -12,6 +12,7 @@ Public Class ListTabsIssue46Tests
     Private Const Provider As String = "d1111111-0000-0000-0000-000000009516"
     Private ReadOnly Payers As String() = {"a1111111-0000-0000-0000-000000009516", "a2222222-0000-0000-0000-000000009516"}
     Private ReadOnly Classes As String() = {"f1111111-0000-0000-0000-000000009516", "f2222222-0000-0000-0000-000000009516"}
+    Private ReadOnly Libraries As String() = {"c1111111-0000-0000-0000-000000009516", "c2222222-0000-0000-0000-000000009516"}
 
     Public Sub New()
         Clean()
@@ -23,10 +24,18 @@ Public Class ListTabsIssue46Tests
             Exec("INSERT INTO practice_location_payers (practice_id, location_id, payer_id, ub92_facility_type, ub92_bill_class, ub92_frequency) VALUES (@p0, @p1, @p2, '1', '3', '1')", Practice, Location, Payers(i))
             Exec("INSERT INTO pract_loc_payers_link (practice_id, location_id, payer_id, provider_id) VALUES (@p0, @p1, @p2, @p3)", Practice, New Guid(Location), New Guid(Payers(i)), New Guid(Provider))
         Next
+        Exec("INSERT INTO library_mstr (library_id, description, delete_ind, library_type) VALUES (@p0, 'Commercial Edits', 'N', 'CE'), (@p1, 'Medicare Edits', 'N', 'CE')", New Guid(Libraries(0)), New Guid(Libraries(1)))
+        Exec("INSERT INTO practice_libraries (practice_id, library_id, library_type) VALUES (@p0, @p1, 'CE'), (@p0, @p2, 'CE')", Practice, New Guid(Libraries(0)), New Guid(Libraries(1)))
+        Exec("INSERT INTO claim_edits (claim_edit_id, claim_edit_desc, severity_code, claim_edit_form) VALUES (951601, 'Missing referring provider', 'C', 'HCFA'), (951602, 'Diagnosis pointer unused', 'W', 'HCFA')")
+        Exec("INSERT INTO claim_edit_mstr (library_id, claim_edit_id, claim_edit_enabled_ind) VALUES (@p0, 951601, 'Y'), (@p0, 951602, 'N'), (@p1, 951601, 'Y')", New Guid(Libraries(0)), New Guid(Libraries(1)))
         Session(Practice, Enterprise)
     End Sub
 
     Private Sub Clean()
+        Exec("DELETE FROM claim_edit_mstr WHERE claim_edit_id IN (951601, 951602)")
+        Exec("DELETE FROM claim_edits WHERE claim_edit_id IN (951601, 951602)")
+        Exec("DELETE FROM practice_libraries WHERE practice_id = @p0", Practice)
+        Exec("DELETE FROM library_mstr WHERE library_id IN (@p0, @p1)", New Guid(Libraries(0)), New Guid(Libraries(1)))
         Exec("DELETE FROM pract_loc_payers_link WHERE practice_id = @p0", Practice)
         Exec("DELETE FROM practice_location_payers WHERE practice_id = @p0", Practice)
         Exec("DELETE FROM practice_location_xref WHERE practice_id = @p0", Practice)
@@ -84,6 +93,16 @@ Public Class ListTabsIssue46Tests
         Assert.Contains("Medicaid 9516", result.Item1)
         Assert.Equal({"Medicaid 9516"}, result.Item2)
         Assert.Equal({"Best Care"}, result.Item3.Column("Payer Name"))
+    End Sub
+
+    ' Claim edit listing: the claim edit library tab lists the practice's claim edit libraries; one picked leaves its edits.
+    <Fact>
+    Public Sub ClaimEditListingNarrowedByALibraryPickedOnItsTab()
+        Dim result = Pick(52, "Medicare Edits", AddressOf modReportListings.MMRptClaimEditMstr)
+        Assert.Empty(result.Item3.Messages)
+        Assert.Equal({"Commercial Edits", "Medicare Edits"}, result.Item1)
+        Assert.Equal({"Medicare Edits"}, result.Item2)
+        Assert.Equal({"Medicare Edits"}, result.Item3.Column("Lib Name"))
     End Sub
 
 End Class
