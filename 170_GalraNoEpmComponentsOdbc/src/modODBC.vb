@@ -987,7 +987,7 @@ Module modODBC
             Case TransTypeFormat.mmFormatNoneAdjust
                 sItem = sTemp
 
-            Case TransTypeFormat.mmFormatDateChar4    'ccyy-mm-dd to mm/dd/ccyy and back
+            Case TransTypeFormat.mmFormatDateChar4, TransTypeFormat.mmFormatDateTimeDate    'ccyy-mm-dd to mm/dd/ccyy and back
                 If bSwitch Then
                     sItem = Mid(sTemp, 6, 2) & "/" & Mid(sTemp, 9, 2) & "/" & Mid(sTemp, 1, 4)
                     If Trim(sItem) = "//" Then sItem = Nothing
