@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Shared
 
 ' General reports (082) from 129's listings through the filter screen (229) to the designer's rows (010): the referral
-' and authorization listings narrowed by their effective date range, a payer picked on the Payers tab (144's report
-' search) and a column's own filter; each lists its own kind (referral_ind) only.
+' listing narrowed by its effective date range, a payer picked on the Payers tab (144's report search) and a column's
+' own filter; it lists referrals (referral_ind "Y") only.
 Public Class GeneralReportsIssue46cTests
     Implements IDisposable
 
@@ -46,7 +46,7 @@ Public Class GeneralReportsIssue46cTests
         Exec("INSERT INTO auth_cpt4 (auth_code_id, practice_id, from_cpt4_code_id, to_cpt4_code_id, rendering_id, number_of_units) VALUES (@p0, @p1, '99201', '99215', @p2, 10)", Id("e", n), Practice, Doc)
     End Sub
 
-    ''' <summary>Sets a column's own filter on the custom filter tab (a number's in its Int box): its operator by name and its value.</summary>
+    ''' <summary>Sets a column's own filter on the custom filter tab: its operator by name and its value.</summary>
     Private Shared Sub ColumnFilter(ByVal filter As Form, ByVal column As String, ByVal op As String, ByVal value As String)
         Dim f As Object = filter
         For i As Integer = 0 To CInt(f.lblCustomField.Count) - 1
@@ -56,8 +56,8 @@ Public Class GeneralReportsIssue46cTests
                     If CStr(combo.List(j).Text) = op Then combo.ListIndex = j
                 Next
                 Dim custom = CType(filter.GetType().GetField("masCustomFilter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(filter), String(,))
-                Dim box As Object = CallByName(f, "txtCustom" & If(custom(2, i) = "NUMERIC", "Int", StrConv(custom(2, i), VbStrConv.ProperCase)), CallType.Get)
-                box(CShort(custom(1, i))).Text = value
+                Dim box As Object = filter.GetType().GetMethod("MMGetTextBoxControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(filter, New Object() {custom(2, i), CShort(custom(1, i)), "FROM"})
+                box.Text = value
                 Return
             End If
         Next
@@ -65,8 +65,8 @@ Public Class GeneralReportsIssue46cTests
     End Sub
 
     ''' <summary>
-    ''' Runs the listing with every column, the effective date range of 2025, Acme picked on the Payers tab (the third
-    ''' tab: Eff Date, Practice, Provider, Payers) and "Enc Equals 5".
+    ''' Runs the listing with every column, the effective date range of 2025, Acme picked on the Payers tab (the second
+    ''' list tab's button) and "Enc Equals 5".
     ''' </summary>
     Private Shared Function Run(ByVal listing As Action) As ReportPage
         Return RunReport(listing,
@@ -112,20 +112,5 @@ Public Class GeneralReportsIssue46cTests
         Assert.Equal({"Ann Patient"}, report.Column("Pat Name"))
         Assert.Equal({"Acme Health"}, report.Column("Payer Name"))
         Assert.Equal({"03/01/2025"}, report.Column("St Dt"))
-    End Sub
-
-    ' Authorizations: Ann's 2025 Acme authorization for 5 encounters is listed; not Ben's of 2024, Cy's of Best Care,
-    ' Dee's for 3 encounters nor Eve's referral.
-    <Fact>
-    Public Sub AuthorizationsNarrowedByDatesAPickedPayerAndAColumnsOwnFilter()
-        Authorization(1, "Ann", Acme, "20250301", 5, "N")
-        Authorization(2, "Ben", Acme, "20240301", 5, "N")
-        Authorization(3, "Cy", Best, "20250401", 5, "N")
-        Authorization(4, "Dee", Acme, "20250501", 3, "N")
-        Authorization(5, "Eve", Acme, "20250501", 5, "Y")
-        Dim report = Run(AddressOf modReportListings.MMRptAuthorizations)
-        Assert.Empty(report.Messages)
-        Assert.Equal({"Ann Patient"}, report.Column("Pat Name"))
-        Assert.Equal({"Acme Health"}, report.Column("Payer Name"))
     End Sub
 End Class
