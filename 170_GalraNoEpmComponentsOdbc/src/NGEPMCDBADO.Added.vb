@@ -150,12 +150,15 @@ Partial Public Class NGEPMCDBADO
     ''' (mmFormatLastFirstName) or as first and last name (ngName), a time-zoned date or time as the value and its
     ''' zone id (the ...TZ formats), an address line as city, state and zip (mmFormatStateCityZipOriginal) or as
     ''' city, state, zip and country (mmFormatStateCityZip, mmFormatCityStateZipCountry), a zip and its country
-    ''' (mmFormatZipCountry), a phone number and its extension (mmFormatPhoneWExt). FormatCol counts the columns of
+    ''' (mmFormatZipCountry), a phone number and its extension (mmFormatPhoneWExt), an address as its two lines, city, state,
+    ''' zip and country (mmFormatFullAddressCountry). FormatCol counts the columns of
     ''' Columns, after the VarColumns.
     ''' </summary>
     Private Shared Function FormatSpan(ByVal eFormat As TransTypeFormat) As Short
         If eFormat = TransTypeFormat.ngName Then Return 2
         Select Case eFormat Mod 1000
+            Case TransTypeFormat.mmFormatFullAddressCountry
+                Return 6
             Case TransTypeFormat.mmFormatStateCityZip, TransTypeFormat.mmFormatCityStateZipCountry
                 Return 4
             Case TransTypeFormat.mmFormatFullName, TransTypeFormat.mmFormatFirstLastName, TransTypeFormat.mmFormatFullNameLFM,
@@ -201,7 +204,8 @@ Partial Public Class NGEPMCDBADO
 
     ''' <summary>
     ''' One row's columns with each multi-column format's columns joined into one: "First Middle Last" (or "First Last"),
-    ''' "Last, First Middle", "Last, First", "City, ST Zip" and a zip (the country, where selected, is not shown), "Phone xExt",
+    ''' "Last, First Middle", "Last, First", "City, ST Zip", "Line 1, Line 2, City, ST Zip" and a zip (the country, where
+    ''' selected, is not shown), "Phone xExt",
     ''' and a time-zoned value as the value (the zone id is the reference the value was written in); then each column
     ''' past the VarColumns is formatted as FormatBase shows its format.
     ''' </summary>
@@ -211,7 +215,7 @@ Partial Public Class NGEPMCDBADO
         For iCol As Short = 1 To iCols
             Dim eFormat As TransTypeFormat = If(iCol > iVarCols, cTrans.FormatCol(iCol - iVarCols), TransTypeFormat.mmFormatText)
             Dim iSpan As Short = If(iCol > iVarCols, FormatSpan(eFormat), 1S)
-            Dim asPart(3) As String
+            Dim asPart(5) As String
             For i As Short = 0 To iSpan - 1S
                 asPart(i) = If(iSel + i < asSelected.Length, Trim(asSelected(iSel + i)), String.Empty)
             Next i
@@ -228,6 +232,8 @@ Partial Public Class NGEPMCDBADO
                     If asRow(iCol).EndsWith(",") Then asRow(iCol) = Trim(asRow(iCol).TrimEnd(","c))
                 Case TransTypeFormat.mmFormatPhoneWExt
                     asRow(iCol) = If(asPart(1) = String.Empty, asPart(0), asPart(0) & " x" & asPart(1))
+                Case TransTypeFormat.mmFormatFullAddressCountry
+                    asRow(iCol) = Join({asPart(0), asPart(1), Trim(asPart(2) & ", " & Trim(asPart(3) & " " & asPart(4))).Trim(","c, " "c)}.Where(Function(x) x <> String.Empty).ToArray(), ", ")
                 Case Else
                     asRow(iCol) = If(iSpan = 1, asSelected(iSel), asPart(0))
             End Select
