@@ -241,9 +241,11 @@ Partial Public Class MITAREXReportMisc
 				ReDim ObjectsArray(1)
 				ObjectsArray(1) = New MITAREXTransTSType
 				ObjectsArray(1).Sql = mcODBC.CreateIndexConversion(True, True) & " XPK" & sName & " ON " & sName & "(reason_code_subgrouping2_id)"
-			' Five payer list types share this shape, a required payer_id plus an optional
-			' other_tab_ind. Only payer_id is in the index key.
-			Case ListItemType.dbReportPayers, ListItemType.dbReportContractPayers, ListItemType.dbReportContractGroupPayers, ListItemType.dbReportClientPayers, ListItemType.dbReportRecallPayers
+			' Five payer list types and the filter screen's other payer tabs (responsible, primary, secondary and
+			' tertiary payer, which 229 fills as it fills the payers) share this shape, a required payer_id plus an
+			' optional other_tab_ind. Only payer_id is in the index key.
+			Case ListItemType.dbReportPayers, ListItemType.dbReportContractPayers, ListItemType.dbReportContractGroupPayers, ListItemType.dbReportClientPayers, ListItemType.dbReportRecallPayers,
+				ReportTempTbls.mmRespPayerTempTbl, ReportTempTbls.mmPayerNameTempTbl, ReportTempTbls.mmPayerSecNameTempTbl, ReportTempTbls.mmPayerTertNameTempTbl
 				ObjectsArray(1).Sql = mcODBC.CreateTempTableConversion(sName, Nothing) & " (payer_id uniqueidentifier not null, other_tab_ind char(1) null)" & mcODBC.CreateTempTableOnCommitPreserveRows()
 				ReturnValue = mcMisc.Process(mcODBC.DBExecManyTS(ObjectsArray, False, False))
 				If mcODBC IsNot Nothing AndAlso mcODBCRS IsNot Nothing AndAlso mcODBC.DBServer <> mcODBCRS.DBServer AndAlso mcODBCRS.DBName <> vbNullString Then

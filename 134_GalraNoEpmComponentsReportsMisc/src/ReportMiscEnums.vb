@@ -73,7 +73,7 @@ Public Enum ListItemType
     dbReportPayers = ReportTempTbls.mmPayerTempTbl
     dbReportPersons = 194
     dbReportPractices = ReportTempTbls.mmPracticeTempTbl
-    dbReportPrimaryPayer = ReportTempTbls.mmPayerNameTempTbl
+    dbReportPrimaryPayer = 195
     dbReportProviderSubgrouping1 = ReportTempTbls.mmProviderSubgrouping1TempTbl
     dbReportProviderSubgrouping2 = ReportTempTbls.mmProviderSubgrouping2TempTbl
     dbReportProviders = ReportTempTbls.mmAttendPhysTempTbl
@@ -86,7 +86,7 @@ Public Enum ListItemType
     dbReportRejLetterCode = 200
     dbReportReservedProviders = 201
     dbReportResources = ReportTempTbls.mmResourceTempTbl
-    dbReportSecondaryPayer = ReportTempTbls.mmPayerSecNameTempTbl
+    dbReportSecondaryPayer = 202
     dbReportServiceItems = 203
     dbReportSlidingFee = ReportTempTbls.mmSlidingFeeTempTbl
     dbReportSlidingFeeDetail = ReportTempTbls.mmSlidingFeeDetailTempTbl

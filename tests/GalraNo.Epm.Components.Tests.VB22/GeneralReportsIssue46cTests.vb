@@ -113,4 +113,19 @@ Public Class GeneralReportsIssue46cTests
         Assert.Equal({"Acme Health"}, report.Column("Payer Name"))
         Assert.Equal({"03/01/2025"}, report.Column("St Dt"))
     End Sub
+
+    ' Authorizations: Ann's 2025 Acme authorization for 5 encounters is listed; not Ben's of 2024, Cy's of Best Care,
+    ' Dee's for 3 encounters nor Eve's referral.
+    <Fact>
+    Public Sub AuthorizationsNarrowedByDatesAPickedPayerAndAColumnsOwnFilter()
+        Authorization(1, "Ann", Acme, "20250301", 5, "N")
+        Authorization(2, "Ben", Acme, "20240301", 5, "N")
+        Authorization(3, "Cy", Best, "20250401", 5, "N")
+        Authorization(4, "Dee", Acme, "20250501", 3, "N")
+        Authorization(5, "Eve", Acme, "20250501", 5, "Y")
+        Dim report = Run(AddressOf modReportListings.MMRptAuthorizations)
+        Assert.Empty(report.Messages)
+        Assert.Equal({"Ann Patient"}, report.Column("Pat Name"))
+        Assert.Equal({"Acme Health"}, report.Column("Payer Name"))
+    End Sub
 End Class
