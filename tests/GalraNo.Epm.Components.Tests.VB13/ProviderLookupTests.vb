@@ -19,10 +19,15 @@ Public Class ProviderLookupTests
         Clean()
         m_Local.ExecuteNonQuery("INSERT INTO provider_mstr (provider_id, first_name, last_name, middle_name, description, delete_ind, national_provider_id, address_line_1, address_line_2, city, state, zip) " &
                                 "VALUES (@id, 'Ann', 'Zzlookup', 'Q', 'Zzlookup, Ann MD', 'N', '1234567893', '1 Main St', '', 'Springfield', 'IL', '62701')", New SmartParam("@id", ProviderId))
+        ' The provider subgrouping list that the lookup's drop-downs load; the session reads the master lists again, as
+        ' after 30 seconds (another class's session may have read them before this row was written).
+        m_Local.ExecuteNonQuery("INSERT INTO mstr_lists (mstr_list_type, mstr_list_item_id, mstr_list_item_desc, delete_ind) VALUES ('provider_subgrouping', @id, 'Zzlookup Group', 'N')", New SmartParam("@id", ProviderId))
+        GetType(NGEPMCDBADO).GetField("mlMLTimer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, 0)
     End Sub
 
     Private Sub Clean()
         m_Local.ExecuteNonQuery("DELETE FROM provider_mstr WHERE provider_id = @id", New SmartParam("@id", ProviderId))
+        m_Local.ExecuteNonQuery("DELETE FROM mstr_lists WHERE mstr_list_item_id = @id", New SmartParam("@id", ProviderId))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
