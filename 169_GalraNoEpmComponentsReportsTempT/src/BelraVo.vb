@@ -93,7 +93,7 @@ Public Class BelraVo
     PAYER_SUB_GROUPING_1_FILTER = 62    ' mmPayerSubGrouping1TempTbl
     PAYER_SUB_GROUPING_2_FILTER = 63    ' mmPayerSubGrouping2TempTbl
     STRING_CHARACTER = 1                ' mmCustomTempTbl: the report-rows table
-    STRING_ASSOCIATION = 253            ' unique
+    STRING_ASSOCIATION = 2              ' mmAttendPhysTempTbl: the AP provider table
     CreateInsert = 1                    ' 243 Sql.Financial: the report-rows table
   End Enum
   Public Enum gclsTempTblTypeEnum As Byte
