@@ -81,8 +81,8 @@ namespace SqlServer
             StripHints(t);
             Names(t, sessionValue);
             Exec(t);
-            DeleteWithoutFrom(t);
-            InsertWithoutInto(t);
+            WordLeftOut(t, "DELETE", "FROM");
+            WordLeftOut(t, "INSERT", "INTO");
             SelectListAliases(t);
             UpdateFrom(t);
             Functions(t);
@@ -635,31 +635,20 @@ namespace SqlServer
             t.AddRange(Tokenize("SELECT * FROM " + name + "(" + args.ToString().Trim() + ")"));
         }
 
-        /// <summary>"DELETE t WHERE ..." (FROM left out) is "DELETE FROM t WHERE ...".</summary>
-        private static void DeleteWithoutFrom(List<Tok> t)
+        /// <summary>
+        /// A statement's optional word that T-SQL lets out and PostgreSQL does not: "DELETE t WHERE ..." is
+        /// "DELETE FROM t WHERE ...", "INSERT t (...) VALUES|SELECT ..." is "INSERT INTO t ...".
+        /// </summary>
+        private static void WordLeftOut(List<Tok> t, string statement, string word)
         {
             for (int i = 0; i < t.Count; i++)
             {
                 int p = Prev(t, i - 1);
-                if (!t[i].Is("DELETE") || p >= 0 && t[p].Kind != K.Semi)
+                if (!t[i].Is(statement) || p >= 0 && t[p].Kind != K.Semi)
                     continue;
                 int n = Next(t, i + 1);
-                if (n >= 0 && (t[n].Kind == K.Word || t[n].Kind == K.QIdent) && !t[n].Is("FROM"))
-                    t[i] = new Tok(K.Word, t[i].Text + " FROM");
-            }
-        }
-
-        /// <summary>"INSERT t (...) VALUES|SELECT ...": T-SQL's INTO is optional, PostgreSQL's is not.</summary>
-        private static void InsertWithoutInto(List<Tok> t)
-        {
-            for (int i = 0; i < t.Count; i++)
-            {
-                int p = Prev(t, i - 1);
-                if (!t[i].Is("INSERT") || p >= 0 && t[p].Kind != K.Semi)
-                    continue;
-                int n = Next(t, i + 1);
-                if (n >= 0 && (t[n].Kind == K.Word || t[n].Kind == K.QIdent) && !t[n].Is("INTO"))
-                    t[i] = new Tok(K.Word, t[i].Text + " INTO");
+                if (n >= 0 && (t[n].Kind == K.Word || t[n].Kind == K.QIdent) && !t[n].Is(word))
+                    t[i] = new Tok(K.Word, t[i].Text + " " + word);
             }
         }
 
