@@ -62,6 +62,20 @@ Public Class GeneralReportsIssue46Tests
         Assert.Equal({"Collections", "Deceased"}, report.Column("Description"))
     End Sub
 
+    ' Patient status with all the user's practices taken on the Practices tab (issue 45): the practice filter table
+    ' holds four rows, which the designer joins into the statement that reads patient_status_mstr; the current
+    ' practice's two statuses are listed.
+    <Fact>
+    Public Sub PatientStatusForAllTheUsersPractices()
+        Dim report = RunReport(AddressOf modReportListings.MMRptPatientStatus,
+                               Sub(filter)
+                                   Dim f As Object = filter
+                                   f.chkTempTable(0).CheckState = CheckState.Checked
+                               End Sub)
+        Assert.Empty(report.Messages)
+        Assert.Equal({"Collections", "Deceased"}, report.Column("Description"))
+    End Sub
+
     ' Downtime listing: the designer opens with the listing's header (its practice title line is the practice's
     ' title preference, as the other listings give it).
     <Fact>
