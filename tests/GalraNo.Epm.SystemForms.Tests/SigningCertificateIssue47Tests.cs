@@ -38,14 +38,23 @@ namespace GalraNo.Epm.SystemForms.Tests
             Database.Run("DELETE FROM epcs_audit_certificates WHERE user_id = @u", new SmartParam("@u", User));
         }
 
-        /// <summary>A new self-signed certificate with its key, as a PKCS#12 file (openssl; the ciphers Mono reads).</summary>
+        /// <summary>
+        /// A new self-signed certificate with its key, as a PKCS#12 file (openssl; the ciphers Mono reads). Mono's own
+        /// PKCS#12 export of about two keys in a hundred reads back without its key (a Mono fault, not the store's):
+        /// such a key is made again.
+        /// </summary>
         private string MakeCertificate(string password)
         {
             string key = Path.Combine(m_Folder, "key.pem"), cert = Path.Combine(m_Folder, "cert.pem"), pfx = Path.Combine(m_Folder, "cert.pfx");
-            Openssl("req -x509 -newkey rsa:2048 -nodes -keyout " + key + " -out " + cert + " -days 2 -subj /CN=Issue47");
-            Openssl("pkcs12 -export -inkey " + key + " -in " + cert + " -out " + pfx + " -passout pass:" + password
-                + " -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1");
-            return pfx;
+            for (int i = 0; ; i++)
+            {
+                Openssl("req -x509 -newkey rsa:2048 -nodes -keyout " + key + " -out " + cert + " -days 2 -subj /CN=Issue47");
+                Openssl("pkcs12 -export -inkey " + key + " -in " + cert + " -out " + pfx + " -passout pass:" + password
+                    + " -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1");
+                byte[] exported = new X509Certificate2(pfx, password, X509KeyStorageFlags.Exportable).Export(X509ContentType.Pfx, password);
+                if (new X509Certificate2(exported, password).HasPrivateKey || i == 10)
+                    return pfx;
+            }
         }
 
         private static void Openssl(string arguments)
