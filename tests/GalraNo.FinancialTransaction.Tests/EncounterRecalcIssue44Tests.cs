@@ -30,7 +30,16 @@ namespace GalraNo.FinancialTransaction.Tests
         public EncounterRecalcIssue44Tests()
         {
             InstanceMgr.InitializeProcessInstance(new InstanceMgr("GalraNo.FinancialTransaction.Tests"));
-            db = new DatabaseClient(InstanceMgr.ProcessInstance, "Interface58UD2", "testuser", "<password>");
+            try
+            {
+                db = new DatabaseClient(InstanceMgr.ProcessInstance, "Interface58UD2", "testuser", "<password>");
+            }
+            catch (SmartDBException)
+            {
+                // Seen only in whole runs on a fresh machine: the first connection after the confirmation service's
+                // tests ends at the ODBC login timeout ("timeout expired"), and the next one opens at once.
+                db = new DatabaseClient(InstanceMgr.ProcessInstance, "Interface58UD2", "testuser", "<password>");
+            }
             Clean();
             var engine = new ChargeEngine();
             var charge = new ChargeData
