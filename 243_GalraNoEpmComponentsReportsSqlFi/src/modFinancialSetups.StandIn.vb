@@ -8,40 +8,8 @@ Module modFinancialSetupsStandIn
         Throw New NotSupportedException("The " & sSetup & " report definition is not available.")
     End Sub
 
-    Public Sub NGSetupAgingCategoriesLineItem()
-        NotAvailable("aging categories by line item")
-    End Sub
-
-    Public Sub NGSetupAnesthesiaConcurrencyAuditLog()
-        NotAvailable("anesthesia concurrency audit log")
-    End Sub
-
-    Public Sub NGSetupCharges(ByVal reportType As String)
-        NotAvailable("charges")
-    End Sub
-
-    Public Sub NGSetupContractualAnalysis()
-        NotAvailable("contractual analysis")
-    End Sub
-
-    Public Sub NGSetupInsuranceDetail()
-        NotAvailable("insurance detail")
-    End Sub
-
-    Public Sub NGSetupInsuranceSummary()
-        NotAvailable("insurance summary")
-    End Sub
-
-    Public Sub NGSetupMonthlySIMAmountTransactions(ByVal bAmount As Boolean)
-        NotAvailable("monthly SIM transactions")
-    End Sub
-
     Public Sub NGSetupMonthlyTransDetailPrimaryPayer()
         NotAvailable("monthly transaction detail by primary payer")
-    End Sub
-
-    Public Sub NGSetupMonthlyTransDetail()
-        NotAvailable("monthly transaction detail")
     End Sub
 
     Public Sub NGSetupMonthlyTransSummary()
@@ -68,28 +36,12 @@ Module modFinancialSetupsStandIn
         NotAvailable("adjustments")
     End Sub
 
-    Public Sub NGSetupMonthlyChangeInAR(ByVal bPrimaryPayer As Boolean, ByVal bEncRate As Boolean)
-        NotAvailable("monthly change in A/R")
-    End Sub
-
     Public Sub NGSetupCollectionReceivable(ByVal bPrimaryPayer As Boolean, ByVal sReportName As String)
         NotAvailable("collection receivable")
     End Sub
 
-    Public Sub NGSetupAgingCategoryByEncounter()
-        NotAvailable("aging categories by encounter")
-    End Sub
-
     Public Sub NGSetupReasonCodesByLineItem(ByVal sType As String)
         NotAvailable("reason codes by line item")
-    End Sub
-
-    Public Sub NGSetupProviderProdRVU()
-        NotAvailable("provider productivity RVU")
-    End Sub
-
-    Public Sub NGSetupMonthlySIMTransactionsSource()
-        NotAvailable("monthly SIM transactions by source")
     End Sub
 
     Public Sub NGSetupEncountersCols(ByVal sTitle As String)

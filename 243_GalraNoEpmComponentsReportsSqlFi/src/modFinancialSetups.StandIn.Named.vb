@@ -1,0 +1,57 @@
+' Stand-in for the report setups that MITAREXFinancialRpts calls and of which the first commit holds
+' only the call and the name: each stops with an error that the report listing (129) shows.
+Module modFinancialSetupsNamedStandIn
+
+    Private Sub NotAvailable(ByVal sSetup As String)
+        Throw New NotSupportedException("The " & sSetup & " report definition is not available.")
+    End Sub
+
+    Public Sub NGSetupAgingCategoriesLineItem()
+        NotAvailable("aging categories by line item")
+    End Sub
+
+    Public Sub NGSetupAnesthesiaConcurrencyAuditLog()
+        NotAvailable("anesthesia concurrency audit log")
+    End Sub
+
+    Public Sub NGSetupCharges(ByVal reportType As String)
+        NotAvailable("charges")
+    End Sub
+
+    Public Sub NGSetupContractualAnalysis()
+        NotAvailable("contractual analysis")
+    End Sub
+
+    Public Sub NGSetupInsuranceDetail()
+        NotAvailable("insurance detail")
+    End Sub
+
+    Public Sub NGSetupInsuranceSummary()
+        NotAvailable("insurance summary")
+    End Sub
+
+    Public Sub NGSetupMonthlySIMAmountTransactions(ByVal bAmount As Boolean)
+        NotAvailable("monthly SIM transactions")
+    End Sub
+
+    Public Sub NGSetupMonthlyTransDetail()
+        NotAvailable("monthly transaction detail")
+    End Sub
+
+    Public Sub NGSetupMonthlyChangeInAR(ByVal bPrimaryPayer As Boolean, ByVal bEncRate As Boolean)
+        NotAvailable("monthly change in A/R")
+    End Sub
+
+    Public Sub NGSetupAgingCategoryByEncounter()
+        NotAvailable("aging categories by encounter")
+    End Sub
+
+    Public Sub NGSetupProviderProdRVU()
+        NotAvailable("provider productivity RVU")
+    End Sub
+
+    Public Sub NGSetupMonthlySIMTransactionsSource()
+        NotAvailable("monthly SIM transactions by source")
+    End Sub
+
+End Module
