@@ -39,6 +39,9 @@ namespace GalraNo.Shared.Letters
         public Letter()
         {
             PageSetup = new LetterPageSetup();
+            // A new letter starts with an empty table of merge field aliases, which is saved with it; every read
+            // reconciles the table (LetterRepository.ReconcileAliasFieldNumbers) without a null check.
+            AliasTokenTable = new List<Utilities.AliasToken>();
         }
     }
 
