@@ -379,8 +379,9 @@ namespace GalraNo.Dialogs
                 {
                     this.diagnosisGroupsControl.DeleteFromFavoriteGroup(tsmi.Tag.ToString(), this.searchResults.SelectedRows[0]);
                     // The row is taken out of the grid right after deletion from the group. This
-                    // is needed because the grid is showing that favorite group's contents.
-                    this.searchResults.Rows.RemoveAt(this.searchResults.SelectedRows[0].Index);
+                    // is needed because the grid is showing that favorite group's contents. It is
+                    // taken out of the list the grid is bound to, which the grid then follows.
+                    this.m_BindingList.Remove((DiagnosisSearchResult)this.searchResults.SelectedRows[0].DataBoundItem);
                 }
             }
             catch (Exception ex)
