@@ -64,6 +64,24 @@ namespace GalraNo.Authentication.Tests
         }
 
         [Fact]
+        public void TheDirectoryUserWithTheRightPasswordIsAccepted()
+        {
+            var messages = new List<string>();
+
+            Assert.True(SignOn("nurse55", "Right-Pass-55", Domain, messages));
+            Assert.Empty(messages);
+        }
+
+        [Fact]
+        public void AWrongPasswordIsRefused()
+        {
+            var messages = new List<string>();
+
+            Assert.False(SignOn("nurse55", "Wrong-Pass-55", Domain, messages));
+            Assert.Equal(new[] { "Error authenticating user. The user name or password is incorrect." + Environment.NewLine }, messages);
+        }
+
+        [Fact]
         public void ALogonNameThatTheDirectoryDoesNotHoldIsRefused()
         {
             var messages = new List<string>();
