@@ -225,13 +225,14 @@ Partial Friend Class frmEncounterPayer
 		gcPlaybook.MMPostMessage(Playbook.QBCalls.mmWREncounterInsChange, Me, msPersonID, msEncounterID)
 		mbDirty = False
 
-		Me.Close()
-
 		'Re-order gaps on person payer ids
 		mclsEncounterPayers.MMGetCOBOrder("AFTER", mclstPayers, 6)
 		If mclsEncounterPayers.MMCOBOrderChanged Then
 			mclsEncounterPayers.MMEncInsReorderedSigEvent(msPersonID, msEncounterID)
 		End If
+
+		' Closed last: Mono raises FormClosed (which drops the payer objects) inside Close, where Windows waits for the end of this handler.
+		Me.Close()
 
 exit_Handler:
         oSigEvents = Nothing
