@@ -41,7 +41,7 @@ Partial Class frmPersonLookup
         Me.txtHomePhone = New GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx()
         Me.cmdUDSearch = New GalraNo.Epm.Components.UI.MITAREXFpBtn()
         Me.txtUDSearch = New GalraNo.Epm.Components.UI.MITAREXMaskedTextBoxEx()
-        Me.txtSiteID = New System.Windows.Forms.TextBox()
+        Me.txtSiteID = New EmptyForNothingTextBox()
         Me.txtZipCode = New System.Windows.Forms.TextBox()
         Me.txtAddress1 = New System.Windows.Forms.TextBox()
         Me.fraICS = New System.Windows.Forms.GroupBox()
