@@ -245,13 +245,13 @@ L1:
         Next
         TSnode = Nothing
 
-        oNodeList = xmlDoc.SelectNodes("RESPONSES/TRANSACTION_INFORMATION/PAYER_QUALIFIER")
+        oNodeList = xmlDoc.SelectNodes("RESPONSES/TRANSACTION_INFORMATION/PAYER_IDENTIFICATION/QUALIFIER")
         For Each TSnode In oNodeList
             msPayerQualifier = TSnode.InnerText
         Next
         TSnode = Nothing
 
-        oNodeList = xmlDoc.SelectNodes("RESPONSES/TRANSACTION_INFORMATION/PAYER_DEFINITION")
+        oNodeList = xmlDoc.SelectNodes("RESPONSES/TRANSACTION_INFORMATION/PAYER_IDENTIFICATION/DEFINITION")
         For Each TSnode In oNodeList
             msPayerDefinition = TSnode.InnerText
         Next

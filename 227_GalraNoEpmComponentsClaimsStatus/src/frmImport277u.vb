@@ -366,7 +366,11 @@ Partial Public Class frmImport277u
                         ' Each converted level gets a new ID. Archive277File later sees only the
                         ' last one.
                         msClaimStatusArchiveID = mcODBC.CreateGUID()
-                        MMInsertClaimStatusData(xmlDoc)
+                        ' Stored only with statuses of its own (TRN/STC at the provider level):
+                        ' its parties are stored with each level below it.
+                        If xmlDoc.SelectSingleNode("RESPONSES/CLAIM_STATUS_INFORMATION") IsNot Nothing Then
+                            MMInsertClaimStatusData(xmlDoc)
+                        End If
 
                     ' Subscriber level. Its HL text is held in sSTHLSuffix. With HL04 = 0 (no
                     ' child levels, and also when HL04 is empty, since Val("") is 0) the
@@ -505,13 +509,13 @@ ErrorHandler:
         Next
         xmlHCCS1 = Nothing
 
-        xmlHCCS1Nodes = xmlDoc.SelectNodes("RESPONSES/TRANSACTION_INFORMATION/PAYER_QUALIFIER")
+        xmlHCCS1Nodes = xmlDoc.SelectNodes("RESPONSES/TRANSACTION_INFORMATION/PAYER_IDENTIFICATION/QUALIFIER")
         For Each xmlHCCS1 In xmlHCCS1Nodes
             msPayerQualifier = xmlHCCS1.InnerText
         Next
         xmlHCCS1 = Nothing
 
-        xmlHCCS1Nodes = xmlDoc.SelectNodes("RESPONSES/TRANSACTION_INFORMATION/PAYER_DEFINITION")
+        xmlHCCS1Nodes = xmlDoc.SelectNodes("RESPONSES/TRANSACTION_INFORMATION/PAYER_IDENTIFICATION/DEFINITION")
         For Each xmlHCCS1 In xmlHCCS1Nodes
             msPayerDefinition = xmlHCCS1.InnerText
         Next

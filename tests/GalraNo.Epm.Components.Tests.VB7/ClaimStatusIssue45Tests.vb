@@ -75,12 +75,11 @@ Public Class ClaimStatusIssue45Tests
     End Function
 
     ' The sample: payer, receiver, provider (level 19, no status of its own) and the subscriber with one claim. The
-    ' provider level is stored on its own, as every level 19 is, and the subscriber's claim with all three parties.
+    ' subscriber's claim is stored with all three parties (the provider level, with no status, only through it).
     <Fact>
     Public Sub ImportStoresThePayerRequesterAndProviderOfTheTransaction()
         Import(ClaimStatusTests.Sample277)
-        Assert.Equal(New String() {"ACME HEALTH|12345|FRONT OFFICE|X67890|CITY CLINIC|1234567893|0",
-                                   "ACME HEALTH|12345|FRONT OFFICE|X67890|CITY CLINIC|1234567893|1"}, Parties().ToArray())
+        Assert.Equal(New String() {"ACME HEALTH|12345|FRONT OFFICE|X67890|CITY CLINIC|1234567893|1"}, Parties().ToArray())
     End Sub
 
     ' A patient below its subscriber (a dependent, HL04 of the subscriber 1) is stored with the parties too, and the
@@ -92,8 +91,7 @@ Public Class ClaimStatusIssue45Tests
             Replace("HL*2*1*21*1~NM1*41*2*FRONT OFFICE*****46*X67890~", "HL*2*1*21*1~NM1*41*2*FRONT OFFICE*****46*X67890~TRN*1*RCV0001~STC*A1:19*20261130*WQ~").
             Replace("HL*4*3*22*0~NM1*QC*1*DOE*JANE*B***MI*W123456789~", "HL*4*3*22*1~NM1*IL*1*DOE*JOHN****MI*W123456789~HL*5*4*23*0~NM1*QC*1*DOE*JANE*B~")
         Import(s277)
-        Assert.Equal(New String() {"ACME HEALTH|12345|FRONT OFFICE|X67890|CITY CLINIC|1234567893|0",
-                                   "ACME HEALTH|12345|FRONT OFFICE|X67890|CITY CLINIC|1234567893|1"}, Parties().ToArray())
+        Assert.Equal(New String() {"ACME HEALTH|12345|FRONT OFFICE|X67890|CITY CLINIC|1234567893|1"}, Parties().ToArray())
         Assert.Equal(New String() {"92275501"}, m_Local.ExecuteSmartValue("SELECT string_agg(ref_trans_trace_nbr, ',') FROM claim_status_claim WHERE transaction_id = @p0",
                                                                          New SmartParam("@p0", TransactionId)).GetString().Split(","c))
     End Sub
