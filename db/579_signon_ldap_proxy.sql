@@ -1,0 +1,4 @@
+-- The directory's proxy account of a domain (110 GetProxyAccount, read by the login screen's directory sign-on and
+-- its workstation group check; saved by 235's LDAP setup): a user_mstr row of the domain whose distinguished name
+-- column holds the account's encrypted password.
+ALTER TABLE user_mstr ADD COLUMN IF NOT EXISTS ldap_distinguished_name varchar(255);

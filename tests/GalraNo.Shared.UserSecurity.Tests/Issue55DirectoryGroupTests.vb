@@ -1,0 +1,148 @@
+Imports System.Net.NetworkInformation
+Imports GalraNo.Shared.Licensing.License
+Imports GalraNo.Shared.UserSecurity
+
+''' <summary>
+''' Issue 55, the directory's group check of the login screen (110): Windows Integrated sign-on is offered
+''' only on a workstation that the domain's directory holds in the group that preference 1722 names. The
+''' directory is the stand-in's file, ActiveDirectory.txt in the Windows folder (WINDIR), written here for
+''' this machine's own domain and name, as the screen looks them up; the Windows user is mapped to a user
+''' of the test's own who may sign on that way (preference 1721).
+''' </summary>
+Public Class Issue55DirectoryGroupTests
+    Implements IDisposable
+
+    Private Const UserId As Integer = 91055
+    Private Const GroupPreference As Integer = 1722
+    Private Const RequiredGroup As String = "EPM Workstations 55"
+    Private Const WindowsIntegrated As String = "Windows Integrated"
+
+    Private ReadOnly m_Domain As String = IPGlobalProperties.GetIPGlobalProperties().DomainName
+
+    Public Sub New()
+        EpmDatabase.Ready()
+        Using db = Database.Open()
+            Database.AddUser(db, UserId, "group55.tester", "Group#Pass55", UserId)
+            Database.Execute(db, "UPDATE user_mstr SET ldap_domain = @p0, ldap_username = @p1 WHERE user_id = @p2", m_Domain, Environment.UserName.ToLower(), UserId)
+            Database.Execute(db, "DELETE FROM preference_list WHERE user_id = @p0 AND preference_id = 1721", UserId)
+            Database.Execute(db, "INSERT INTO preference_list (user_id, preference_id, preference_value) VALUES (@p0, 1721, '1')", UserId)
+            Database.SetPreference(db, 1754, "N")
+        End Using
+    End Sub
+
+    ''' <summary>The rows that would let another test's screen offer Windows Integrated sign-on go again.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Using db = Database.Open()
+            Database.Execute(db, "DELETE FROM preference_list WHERE (user_id = @p0 AND preference_id = 1721) OR (user_id = -1 AND preference_id = @p1)", UserId, GroupPreference)
+            Database.Execute(db, "UPDATE user_mstr SET ldap_domain = '', ldap_username = '' WHERE user_id = @p0", UserId)
+        End Using
+    End Sub
+
+    ''' <summary>The directory: this machine as a computer of the given domain in the given groups (none: not in it).</summary>
+    Private Shared Sub WriteDirectory(ByVal domain As String, ByVal groups As String)
+        Dim lines As New List(Of String) From {"# domain" & vbTab & "kind" & vbTab & "name" & vbTab & "password" & vbTab & "groups"}
+        lines.Add(domain & vbTab & "computer" & vbTab & "OTHER-WS55" & vbTab & "-" & vbTab & RequiredGroup)
+        If groups IsNot Nothing Then
+            lines.Add(domain & vbTab & "computer" & vbTab & Environment.MachineName & vbTab & "-" & vbTab & groups)
+        End If
+        File.WriteAllLines(Path.Combine(Environment.GetEnvironmentVariable("WINDIR"), "ActiveDirectory.txt"), lines)
+    End Sub
+
+    Private Class Screen
+        Public AuthModes As New List(Of String)
+        Public SelectedMode As String
+        Public Result As Boolean
+        Public Failure As Exception
+    End Class
+
+    ''' <summary>
+    ''' Opens the login screen for the EMR and notes the sign-on modes it offers; where Windows Integrated is
+    ''' one, picks the practice and presses Log On with it (the user and password are the Windows session's).
+    ''' </summary>
+    Private Shared Function OpenLoginScreen() As Screen
+        Dim screen As New Screen
+        Dim token As New ZENREROUserAccessToken()
+        token.ProductType = Product.ngEMR
+        token.NGLicense = SignOnTests.EpmLicense()
+        AddHandler token.LoginScreenDisplayed,
+            Sub(sender As Object, e As EventArgs)
+                Dim frm As Form = CType(sender, Form)
+                Try
+                    Dim cboAuthMode = CType(frm.Controls.Find("cboAuthMode", True)(0), ComboBox)
+                    If cboAuthMode.Visible Then screen.AuthModes.AddRange(cboAuthMode.Items.Cast(Of String)())
+                    If screen.AuthModes.Contains(WindowsIntegrated) Then
+                        cboAuthMode.SelectedItem = WindowsIntegrated
+                        screen.SelectedMode = CStr(cboAuthMode.SelectedItem)
+                        Dim cboEnterprise = CType(frm.Controls.Find("cboEnterprise", True)(0), ComboBox)
+                        cboEnterprise.SelectedIndex = cboEnterprise.Items.IndexOf(Database.EnterpriseName)
+                        Dim cboPractice = CType(frm.Controls.Find("cboPractice", True)(0), ComboBox)
+                        cboPractice.SelectedIndex = cboPractice.Items.IndexOf(Database.PracticeName)
+                        CType(frm.Controls.Find("btnLogon", True)(0), Button).PerformClick()
+                    End If
+                Catch ex As Exception
+                    screen.Failure = ex
+                End Try
+                If frm.Visible Then frm.Close()
+            End Sub
+        screen.Result = token.GetLoginScreen()
+        Return screen
+    End Function
+
+    <Fact>
+    Public Sub AWorkstationInTheGroupOffersWindowsIntegratedSignOn_TheWindowsUserGetsAsFarAsTheLicence()
+        Using db = Database.Open()
+            Database.SetPreference(db, GroupPreference, RequiredGroup)
+        End Using
+        WriteDirectory(m_Domain, "Clinic PCs;" & RequiredGroup)
+
+        Using closer As New DialogCloser()
+            Dim screen As Screen = OpenLoginScreen()
+
+            Assert.Null(screen.Failure)
+            Assert.Equal(New String() {WindowsIntegrated, "GalraNo Database"}, screen.AuthModes.ToArray())
+            Assert.Equal(WindowsIntegrated, screen.SelectedMode)
+            ' The directory and the user's practice let the Windows user through; the licence check stops him here.
+            Assert.False(screen.Result)
+            Assert.Contains(closer.Messages, Function(m) m.Contains("License Validation Failed"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Not offered where the workstation is only in other groups, where the directory does not hold it, and
+    ''' where the domain's directory cannot be reached.
+    ''' </summary>
+    <Theory>
+    <InlineData("Clinic PCs", True)>
+    <InlineData(Nothing, True)>
+    <InlineData("Clinic PCs;" & RequiredGroup, False)>
+    Public Sub AWorkstationOutsideTheGroupIsOfferedNoWindowsIntegratedSignOn(ByVal groups As String, ByVal bReachable As Boolean)
+        Using db = Database.Open()
+            Database.SetPreference(db, GroupPreference, RequiredGroup)
+        End Using
+        WriteDirectory(If(bReachable, m_Domain, "elsewhere55.local"), groups)
+
+        Using closer As New DialogCloser()
+            Dim screen As Screen = OpenLoginScreen()
+
+            Assert.Null(screen.Failure)
+            Assert.Empty(screen.AuthModes)
+            Assert.False(screen.Result)
+            Assert.Empty(closer.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithoutAGroupPreferenceTheWorkstationIsNotChecked()
+        Using db = Database.Open()
+            Database.Execute(db, "DELETE FROM preference_list WHERE user_id = -1 AND preference_id = @p0", GroupPreference)
+        End Using
+        WriteDirectory("elsewhere55.local", Nothing)
+
+        Using New DialogCloser()
+            Dim screen As Screen = OpenLoginScreen()
+
+            Assert.Null(screen.Failure)
+            Assert.Contains(WindowsIntegrated, screen.AuthModes)
+        End Using
+    End Sub
+End Class
