@@ -13,6 +13,7 @@ Public Class Issue55DirectoryGroupTests
     Implements IDisposable
 
     Private Const UserId As Integer = 91055
+    Private Const ProxyId As Integer = -91055
     Private Const GroupPreference As Integer = 1722
     Private Const RequiredGroup As String = "EPM Workstations 55"
     Private Const WindowsIntegrated As String = "Windows Integrated"
@@ -35,12 +36,14 @@ Public Class Issue55DirectoryGroupTests
         Using db = Database.Open()
             Database.Execute(db, "DELETE FROM preference_list WHERE (user_id = @p0 AND preference_id = 1721) OR (user_id = -1 AND preference_id = @p1)", UserId, GroupPreference)
             Database.Execute(db, "UPDATE user_mstr SET ldap_domain = '', ldap_username = '' WHERE user_id = @p0", UserId)
+            Database.Execute(db, "DELETE FROM user_mstr WHERE user_id = @p0", ProxyId)
         End Using
     End Sub
 
     ''' <summary>The directory: this machine as a computer of the given domain in the given groups (none: not in it).</summary>
     Private Shared Sub WriteDirectory(ByVal domain As String, ByVal groups As String)
         Dim lines As New List(Of String) From {"# domain" & vbTab & "kind" & vbTab & "name" & vbTab & "password" & vbTab & "groups"}
+        lines.Add(domain & vbTab & "user" & vbTab & "svc55" & vbTab & "Proxy-Pass-55" & vbTab & "Service Accounts")
         lines.Add(domain & vbTab & "computer" & vbTab & "OTHER-WS55" & vbTab & "-" & vbTab & RequiredGroup)
         If groups IsNot Nothing Then
             lines.Add(domain & vbTab & "computer" & vbTab & Environment.MachineName & vbTab & "-" & vbTab & groups)
@@ -128,6 +131,32 @@ Public Class Issue55DirectoryGroupTests
             Assert.Empty(screen.AuthModes)
             Assert.False(screen.Result)
             Assert.Empty(closer.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The domain's proxy account (stored as 235's LDAP setup stores it: the password salted with the account name
+    ''' and encrypted) is the account the directory is asked with; a password the directory refuses turns the option off.
+    ''' </summary>
+    <Theory>
+    <InlineData("Proxy-Pass-55", True)>
+    <InlineData("Stale-Pass-55", False)>
+    Public Sub WithAProxyAccountTheDirectoryIsAskedWithItsPassword(ByVal proxyPassword As String, ByVal bOffered As Boolean)
+        Dim salted As String = String.Format("{0:ss}-AES128--svc55-{1}", DateTime.Now, proxyPassword)
+        Dim stored As String = GalraNo.Core.Cryptography.NGEncrypt.EncryptAES(salted, GalraNo.Core.Cryptography.NGEncrypt.sNG_USER_KEY)
+        Using db = Database.Open()
+            Database.SetPreference(db, GroupPreference, RequiredGroup)
+            Database.Execute(db, "DELETE FROM user_mstr WHERE user_id = @p0", ProxyId)
+            Database.Execute(db, "INSERT INTO user_mstr (user_id, login_id, delete_ind, ldap_domain, ldap_username, ldap_distinguished_name, first_name, last_name) VALUES (@p0, @p1, 'N', @p2, 'svc55', @p3, 'LDAP', @p4)",
+                             ProxyId, "LDAP_Proxy_" & ProxyId, m_Domain, stored, "Proxy_" & ProxyId)
+        End Using
+        WriteDirectory(m_Domain, RequiredGroup)
+
+        Using New DialogCloser()
+            Dim screen As Screen = OpenLoginScreen()
+
+            Assert.Null(screen.Failure)
+            Assert.Equal(bOffered, screen.AuthModes.Contains(WindowsIntegrated))
         End Using
     End Sub
 
