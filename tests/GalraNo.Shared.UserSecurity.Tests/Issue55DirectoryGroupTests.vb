@@ -34,7 +34,7 @@ Public Class Issue55DirectoryGroupTests
     ''' <summary>The rows that would let another test's screen offer Windows Integrated sign-on go again.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Using db = Database.Open()
-            Database.Execute(db, "DELETE FROM preference_list WHERE (user_id = @p0 AND preference_id = 1721) OR (user_id = -1 AND preference_id = @p1)", UserId, GroupPreference)
+            Database.Execute(db, "DELETE FROM preference_list WHERE (user_id = @p0 AND preference_id = 1721) OR (user_id = -1 AND preference_id IN (1719, @p1))", UserId, GroupPreference)
             Database.Execute(db, "UPDATE user_mstr SET ldap_domain = '', ldap_username = '' WHERE user_id = @p0", UserId)
             Database.Execute(db, "DELETE FROM user_mstr WHERE user_id = @p0", ProxyId)
         End Using
@@ -59,10 +59,12 @@ Public Class Issue55DirectoryGroupTests
     End Class
 
     ''' <summary>
-    ''' Opens the login screen for the EMR and notes the sign-on modes it offers; where Windows Integrated is
-    ''' one, picks the practice and presses Log On with it (the user and password are the Windows session's).
+    ''' Opens the login screen for the EMR and notes the sign-on modes it offers; where the mode asked for is one,
+    ''' picks it, the practice and (Active Directory) the domain, user and password, and presses Log On (Windows
+    ''' Integrated signs on the Windows session's user).
     ''' </summary>
-    Private Shared Function OpenLoginScreen() As Screen
+    Private Shared Function OpenLoginScreen(Optional ByVal mode As String = WindowsIntegrated, Optional ByVal domain As String = Nothing,
+                                            Optional ByVal login As String = Nothing, Optional ByVal password As String = Nothing) As Screen
         Dim screen As New Screen
         Dim token As New ZENREROUserAccessToken()
         token.ProductType = Product.ngEMR
@@ -73,9 +75,15 @@ Public Class Issue55DirectoryGroupTests
                 Try
                     Dim cboAuthMode = CType(frm.Controls.Find("cboAuthMode", True)(0), ComboBox)
                     If cboAuthMode.Visible Then screen.AuthModes.AddRange(cboAuthMode.Items.Cast(Of String)())
-                    If screen.AuthModes.Contains(WindowsIntegrated) Then
-                        cboAuthMode.SelectedItem = WindowsIntegrated
+                    If screen.AuthModes.Contains(mode) Then
+                        cboAuthMode.SelectedItem = mode
                         screen.SelectedMode = CStr(cboAuthMode.SelectedItem)
+                        If domain IsNot Nothing Then
+                            Dim cboDomain = CType(frm.Controls.Find("cboDomain", True)(0), ComboBox)
+                            cboDomain.SelectedIndex = cboDomain.Items.IndexOf(domain)
+                            frm.Controls.Find("txtUserName", True)(0).Text = login
+                            frm.Controls.Find("txtPassword", True)(0).Text = password
+                        End If
                         Dim cboEnterprise = CType(frm.Controls.Find("cboEnterprise", True)(0), ComboBox)
                         cboEnterprise.SelectedIndex = cboEnterprise.Items.IndexOf(Database.EnterpriseName)
                         Dim cboPractice = CType(frm.Controls.Find("cboPractice", True)(0), ComboBox)
@@ -157,6 +165,36 @@ Public Class Issue55DirectoryGroupTests
 
             Assert.Null(screen.Failure)
             Assert.Equal(bOffered, screen.AuthModes.Contains(WindowsIntegrated))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Active Directory sign-on (preference 1719) of a directory user mapped to the test's user: a right password
+    ''' gets as far as the licence, a wrong one is refused by the directory's bind. Both run through the proxy
+    ''' account look-up first (none for this domain).
+    ''' </summary>
+    <Theory>
+    <InlineData("Right-Pass-55", True)>
+    <InlineData("Wrong-Pass-55", False)>
+    Public Sub ActiveDirectorySignOnAsksTheDirectoryForTheUsersPassword(ByVal password As String, ByVal bRight As Boolean)
+        Using db = Database.Open()
+            Database.SetPreference(db, 1719, "1")
+            Database.Execute(db, "UPDATE user_mstr SET ldap_domain = 'clinic55.local', ldap_username = 'nurse55' WHERE user_id = @p0", UserId)
+        End Using
+        File.WriteAllLines(Path.Combine(Environment.GetEnvironmentVariable("WINDIR"), "ActiveDirectory.txt"),
+                           New String() {"clinic55.local" & vbTab & "user" & vbTab & "nurse55" & vbTab & "Right-Pass-55" & vbTab & "Clinicians"})
+
+        Using closer As New DialogCloser()
+            Dim screen As Screen = OpenLoginScreen("Active Directory", "clinic55.local", "nurse55", password)
+
+            Assert.Null(screen.Failure)
+            Assert.Equal("Active Directory", screen.SelectedMode)
+            Assert.False(screen.Result)
+            If bRight Then
+                Assert.Contains(closer.Messages, Function(m) m.Contains("License Validation Failed"))
+            Else
+                Assert.Equal(New String() {"Error authenticating user. The user name or password is incorrect." & Environment.NewLine}, closer.Messages.ToArray())
+            End If
         End Using
     End Sub
 
