@@ -7,7 +7,8 @@ Imports GalraNo.Shared.UserSecurity
 ''' only on a workstation that the domain's directory holds in the group that preference 1722 names. The
 ''' directory is the stand-in's file, ActiveDirectory.txt in the Windows folder (WINDIR), written here for
 ''' this machine's own domain and name, as the screen looks them up; the Windows user is mapped to a user
-''' of the test's own who may sign on that way (preference 1721).
+''' of the test's own who may sign on that way (preference 1721). The same screen's Active Directory sign-on
+''' asks the directory for the user's password.
 ''' </summary>
 Public Class Issue55DirectoryGroupTests
     Implements IDisposable
@@ -31,7 +32,7 @@ Public Class Issue55DirectoryGroupTests
         End Using
     End Sub
 
-    ''' <summary>The rows that would let another test's screen offer Windows Integrated sign-on go again.</summary>
+    ''' <summary>The rows that would let another test's screen offer directory sign-on go again.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Using db = Database.Open()
             Database.Execute(db, "DELETE FROM preference_list WHERE (user_id = @p0 AND preference_id = 1721) OR (user_id = -1 AND preference_id IN (1719, @p1))", UserId, GroupPreference)
