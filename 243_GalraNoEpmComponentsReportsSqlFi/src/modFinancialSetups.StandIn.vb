@@ -20,10 +20,6 @@ Module modFinancialSetupsStandIn
         NotAvailable("monthly transaction summary by primary payer")
     End Sub
 
-    Public Sub NGSetupPayments()
-        NotAvailable("payments")
-    End Sub
-
     Public Sub NGSetupRefunds()
         NotAvailable("refunds")
     End Sub

@@ -1,0 +1,115 @@
+Imports GalraNo.Epm.MainApplication.Common
+Imports GalraNo.Epm.Shared
+
+' Issue 51, item 1a: the financial report setups (243) whose column half the first commit holds, run from 129's
+' listings through the filter screen (229) to the designer's rows (010), on rows of this class's practice: a payment's
+' line items narrowed by their post date range and by a rendering provider picked on its tab.
+Public Class Issue51FinancialSetupsTests
+    Implements IDisposable
+
+    Private Const Practice As String = "9551"
+    Private Const Enterprise As String = "95501"
+    Private Const Cora As String = "c1111111-0000-0000-0000-000000009551"
+    Private Const Gamma As String = "a1111111-0000-0000-0000-000000009551"
+    Private Const Delta As String = "a2222222-0000-0000-0000-000000009551"
+    Private Const Payer As String = "b1111111-0000-0000-0000-000000009551"
+    Private Const Visit As String = "e1111111-0000-0000-0000-000000009551"
+
+    Public Sub New()
+        Clean()
+        Exec("INSERT INTO person (enterprise_id, practice_id, person_id, person_nbr, last_name, first_name, city, zip) VALUES (@p0, @p1, @p2, '955101', 'Collect', 'Cora', 'Springfield', '62701')", Enterprise, Practice, Cora)
+        Exec("INSERT INTO patient (enterprise_id, practice_id, person_id, med_rec_nbr) VALUES (@p0, @p1, @p2, '000000955101')", Enterprise, Practice, Cora)
+        Exec("INSERT INTO provider_mstr (provider_id, description, last_name, first_name, delete_ind) VALUES (@p0, 'Dr Gamma', 'Gamma', 'Gil', 'N'), (@p1, 'Dr Delta', 'Delta', 'Dee', 'N')", Gamma, Delta)
+        Exec("INSERT INTO payer_mstr (payer_id, payer_name, delete_ind) VALUES (@p0, 'Acme Health', 'N')", Payer)
+        Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, billable_timestamp, rendering_provider_id) VALUES (@p0, @p1, 955101, 'B', @p2, '2025-03-05 09:00', @p3)",
+             Visit, Practice, Cora, UCase(Gamma))
+        ' Charge 1 is Dr Gamma's, charge 2 Dr Delta's, both of the one encounter.
+        For Each c In {New Object() {"1", Gamma, 100}, New Object() {"2", Delta, 80}}
+            Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, amt, pat_amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, @p5, 0, '2025-03-05', 'U')",
+                 New Guid("f" & New String(CStr(c(0))(0), 7) & "-0000-0000-0000-000000009551"), Practice, New Guid(Visit), New Guid(Cora), New Guid(CStr(c(1))), c(2))
+        Next
+        ' Payment 1 (March 10th, on Dr Gamma's charge) is the one the filters leave: payment 2 pays Dr Delta's charge
+        ' and payment 3 is posted in April.
+        For Each p In {New Object() {"1", "1", "2025-03-10", -60}, New Object() {"2", "2", "2025-03-12", -30}, New Object() {"3", "1", "2025-04-20", -10}}
+            Dim n = CStr(p(0))
+            Dim trans = New Guid("d" & New String(n(0), 7) & "-0000-0000-0000-000000009551")
+            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, batch_nbr, batch_date, person_id, insured_person_id, payer_id, tran_date, type, tran_amt, source, post_ind, post_date, tracking_desc_40, created_by) " &
+                 "VALUES (@p0, @p1, @p2, 'V', '0001', @p3, @p4, @p4, @p5, @p3, 'C', @p6, 'T', 'Y', @p3, @p7, 9551)",
+                 trans, Practice, New Guid(Visit), CDate(p(2)), New Guid(Cora), New Guid(Payer), p(3), "Check " & n)
+            Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, paid_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
+                 trans, New Guid("f" & New String(CStr(p(1))(0), 7) & "-0000-0000-0000-000000009551"), Practice, New Guid(Visit), p(3))
+        Next
+        Session(Practice, Enterprise)
+    End Sub
+
+    Private Sub Clean()
+        For Each table In {"trans_detail", "transactions", "charges", "patient_encounter", "patient", "person"}
+            Exec("DELETE FROM " & table & " WHERE practice_id = @p0", Practice)
+        Next
+        Exec("DELETE FROM provider_mstr WHERE provider_id IN (@p0, @p1)", Gamma, Delta)
+        Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", Payer)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Clean()
+        EndSession(Practice, Enterprise)
+    End Sub
+
+    ''' <summary>Sets the filter screen's date filter of that index to a custom range.</summary>
+    Private Shared Sub DateRange(ByVal filter As Form, ByVal index As Short, ByVal from As String, ByVal [to] As String)
+        Dim f As Object = filter
+        Dim cbo As Object = f.cboFilterDate(index)
+        For j As Integer = 0 To CInt(cbo.ListCount) - 1
+            If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
+        Next
+        f.txtFilterStartDate(index).CtlText = from
+        f.txtFilterEndDate(index).CtlText = [to]
+    End Sub
+
+    ''' <summary>Clicks the list button of the filter screen's tab of the report's temp table of that type.</summary>
+    Private Shared Sub OpenTab(ByVal filter As Form, ByVal tabType As Integer)
+        Dim tables = CType(filter.GetType().GetField("macTempTbls", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(filter), Array)
+        For i As Integer = 1 To tables.Length - 1
+            Dim table As Object = tables.GetValue(i)
+            If CInt(table.TempTblType) = tabType Then
+                CObj(CObj(filter).cmdDrill(CShort(CInt(table.TempTblFilterIndex) - 1))).PerformClick()
+                Return
+            End If
+        Next
+        Throw New InvalidOperationException("No tab of type " & tabType)
+    End Sub
+
+    ''' <summary>In 144's search screen, takes the item whose first column is <paramref name="id"/> and presses OK.</summary>
+    Private Shared Function Take(ByVal id As String) As Action(Of Form)
+        Return Sub(search)
+                   Dim items As Object = UiDriver.Find(Of Control)(search, "lstAvailable")
+                   For i As Integer = 0 To CInt(items.ListCount) - 1
+                       items.Selected(i) = LCase(CStr(items.TextMatrix(i, 0))) = id
+                   Next
+                   CObj(UiDriver.Find(Of Control)(search, "cmdAdd")).PerformClick()
+                   UiDriver.Find(Of Button)(search, "cmdOK").PerformClick()
+               End Sub
+    End Function
+
+    ' Payments: posted in March 2025 with Dr Gamma picked on the Rendering tab, payment 1's line item is listed with its
+    ' encounter, patient, payer and amounts.
+    <Fact>
+    Public Sub PaymentsNarrowedByPostDatesAndAPickedRenderingProvider()
+        Dim report = RunReport(AddressOf modReportListings.MMRptPayments,
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   OpenTab(filter, 2)
+                               End Sub, dialog:=Take(Gamma))
+        Assert.Empty(report.Messages)
+        Assert.Contains("Payments", report.Header)
+        Assert.Equal({"Check 1"}, report.Column("Track Desc").Where(Function(v) v <> "").ToArray())
+        Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("Track Desc")) = "Check 1")
+        Assert.Equal("955101", row(report.Columns.IndexOf("E/I/A/B")))
+        Assert.Equal("Collect, Cora", row(report.Columns.IndexOf("Name")))
+        Assert.Equal("Acme Health", row(report.Columns.IndexOf("Payer Name")))
+        Assert.Equal("Gil Gamma", row(report.Columns.IndexOf("Rendering")))
+        Assert.Equal("$100.00", row(report.Columns.IndexOf("Billed Amt")))
+        Assert.Contains("60.00", row(report.Columns.IndexOf("Pay Amt")))
+    End Sub
+
+End Class
