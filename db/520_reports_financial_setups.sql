@@ -51,3 +51,14 @@ CREATE TABLE IF NOT EXISTS marketing_mstr (
     description varchar(40),
     mrkt_plan   uuid
 );
+
+-- The adjustments report: a line item's sliding fee adjustment (its schedule's detail and the family's size and
+-- income it was made for).
+ALTER TABLE sliding_fee_adjustment_log ADD COLUMN IF NOT EXISTS charge_id uuid;
+ALTER TABLE sliding_fee_adjustment_log ADD COLUMN IF NOT EXISTS sliding_fee_id uuid;
+ALTER TABLE sliding_fee_adjustment_log ADD COLUMN IF NOT EXISTS sliding_fee_detail_id uuid;
+ALTER TABLE sliding_fee_adjustment_log ADD COLUMN IF NOT EXISTS family_size_nbr integer;
+ALTER TABLE sliding_fee_adjustment_log ADD COLUMN IF NOT EXISTS family_income numeric(19,2);
+ALTER TABLE sliding_fee_adjustment_log ADD COLUMN IF NOT EXISTS percentage_discount numeric(19,2);
+ALTER TABLE sliding_fee_sch_dtl_descs ADD COLUMN IF NOT EXISTS sliding_fee_detail_id uuid;
+ALTER TABLE sliding_fee_sch_dtl_descs ADD COLUMN IF NOT EXISTS description varchar(100);

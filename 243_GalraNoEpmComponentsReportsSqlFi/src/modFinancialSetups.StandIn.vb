@@ -28,10 +28,6 @@ Module modFinancialSetupsStandIn
         NotAvailable("transactions by encounter payer")
     End Sub
 
-    Public Sub NGSetupAdjustments()
-        NotAvailable("adjustments")
-    End Sub
-
     Public Sub NGSetupCollectionReceivable(ByVal bPrimaryPayer As Boolean, ByVal sReportName As String)
         NotAvailable("collection receivable")
     End Sub

@@ -28,15 +28,16 @@ Public Class Issue51FinancialSetupsTests
             Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, amt, pat_amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, @p5, 0, '2025-03-05', 'U')",
                  New Guid("f" & New String(CStr(c(0))(0), 7) & "-0000-0000-0000-000000009551"), Practice, New Guid(Visit), New Guid(Cora), New Guid(CStr(c(1))), c(2))
         Next
-        ' Payment 1 (March 10th, on Dr Gamma's charge) is the one the filters leave: payment 2 pays Dr Delta's charge
-        ' and payment 3 is posted in April.
-        For Each p In {New Object() {"1", "1", "2025-03-10", -60}, New Object() {"2", "2", "2025-03-12", -30}, New Object() {"3", "1", "2025-04-20", -10}}
+        ' Payment 1 and adjustment 4 (March, on Dr Gamma's charge) are the ones the filters leave: payment 2 and
+        ' adjustment 5 are on Dr Delta's charge, payment 3 and adjustment 6 are posted in April.
+        For Each p In {New Object() {"1", "1", "2025-03-10", -60, "C"}, New Object() {"2", "2", "2025-03-12", -30, "C"}, New Object() {"3", "1", "2025-04-20", -10, "C"},
+                       New Object() {"4", "1", "2025-03-11", -15, "A"}, New Object() {"5", "2", "2025-03-12", -5, "A"}, New Object() {"6", "1", "2025-04-21", -2, "A"}}
             Dim n = CStr(p(0))
             Dim trans = New Guid("d" & New String(n(0), 7) & "-0000-0000-0000-000000009551")
             Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, batch_nbr, batch_date, person_id, insured_person_id, payer_id, tran_date, type, tran_amt, source, post_ind, post_date, tracking_desc_40, created_by) " &
-                 "VALUES (@p0, @p1, @p2, 'V', '0001', @p3, @p4, @p4, @p5, @p3, 'C', @p6, 'T', 'Y', @p3, @p7, 9551)",
-                 trans, Practice, New Guid(Visit), CDate(p(2)), New Guid(Cora), New Guid(Payer), p(3), "Check " & n)
-            Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, paid_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
+                 "VALUES (@p0, @p1, @p2, 'V', '0001', @p3, @p4, @p4, @p5, @p3, @p8, @p6, 'T', 'Y', @p3, @p7, 9551)",
+                 trans, Practice, New Guid(Visit), CDate(p(2)), New Guid(Cora), New Guid(Payer), p(3), "Tran " & n, p(4))
+            Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, " & If(CStr(p(4)) = "C", "paid_amt", "adj_amt") & ", post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
                  trans, New Guid("f" & New String(CStr(p(1))(0), 7) & "-0000-0000-0000-000000009551"), Practice, New Guid(Visit), p(3))
         Next
         Session(Practice, Enterprise)
@@ -91,19 +92,21 @@ Public Class Issue51FinancialSetupsTests
                End Sub
     End Function
 
+    ''' <summary>The filter step of the line item reports: posted in March 2025, Dr Gamma picked on the Rendering tab.</summary>
+    Private Shared Sub MarchAndGamma(ByVal filter As Form)
+        DateRange(filter, 0, "03/01/2025", "03/31/2025")
+        OpenTab(filter, 2)
+    End Sub
+
     ' Payments: posted in March 2025 with Dr Gamma picked on the Rendering tab, payment 1's line item is listed with its
     ' encounter, patient, payer and amounts.
     <Fact>
     Public Sub PaymentsNarrowedByPostDatesAndAPickedRenderingProvider()
-        Dim report = RunReport(AddressOf modReportListings.MMRptPayments,
-                               Sub(filter)
-                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
-                                   OpenTab(filter, 2)
-                               End Sub, dialog:=Take(Gamma))
+        Dim report = RunReport(AddressOf modReportListings.MMRptPayments, AddressOf MarchAndGamma, dialog:=Take(Gamma))
         Assert.Empty(report.Messages)
         Assert.Contains("Payments", report.Header)
-        Assert.Equal({"Check 1"}, report.Column("Track Desc").Where(Function(v) v <> "").ToArray())
-        Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("Track Desc")) = "Check 1")
+        Assert.Equal({"Tran 1"}, report.Column("Track Desc").Where(Function(v) v <> "").ToArray())
+        Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("Track Desc")) = "Tran 1")
         Assert.Equal("955101", row(report.Columns.IndexOf("E/I/A/B")))
         Assert.Equal("Collect, Cora", row(report.Columns.IndexOf("Name")))
         Assert.Equal("Acme Health", row(report.Columns.IndexOf("Payer Name")))
