@@ -62,3 +62,19 @@ ALTER TABLE sliding_fee_adjustment_log ADD COLUMN IF NOT EXISTS family_income nu
 ALTER TABLE sliding_fee_adjustment_log ADD COLUMN IF NOT EXISTS percentage_discount numeric(19,2);
 ALTER TABLE sliding_fee_sch_dtl_descs ADD COLUMN IF NOT EXISTS sliding_fee_detail_id uuid;
 ALTER TABLE sliding_fee_sch_dtl_descs ADD COLUMN IF NOT EXISTS description varchar(100);
+
+-- The refunds report: a refund's vendor (transactions.external_id1 and external_id2) and its user-defined fields.
+CREATE TABLE IF NOT EXISTS vendor_ext (
+    vendor_ext_id varchar(36),
+    pay_to_code   varchar(20),
+    ud_field1     varchar(50),
+    ud_field2     varchar(50),
+    ud_field3     varchar(50),
+    ud_field4     varchar(50),
+    ud_field5     varchar(50),
+    ud_field6     varchar(50),
+    ud_field7     varchar(50),
+    ud_field8     varchar(50),
+    ud_field9     varchar(50),
+    ud_field10    varchar(50)
+);

@@ -20,10 +20,6 @@ Module modFinancialSetupsStandIn
         NotAvailable("monthly transaction summary by primary payer")
     End Sub
 
-    Public Sub NGSetupRefunds()
-        NotAvailable("refunds")
-    End Sub
-
     Public Sub NGSetupTransactionEncounterPayer(ByVal sType As String)
         NotAvailable("transactions by encounter payer")
     End Sub
@@ -39,14 +35,6 @@ Module modFinancialSetupsStandIn
     Public Sub NGSetupEncountersCols(ByVal sTitle As String)
         NotAvailable("encounters (its columns)")
     End Sub
-
-    ' The statements of the refunds setup above that its columns (modRefunds) name: the setup is held
-    ' nowhere, so the numbers only keep the three payers' statements apart.
-    Friend Enum ReportSource As Short
-        Encounter_Insurance1 = 24391
-        Encounter_Insurance2 = 24392
-        Encounter_Insurance3 = 24393
-    End Enum
 
 End Module
 

@@ -45,9 +45,10 @@ Friend Module modLineItemTransSql
     ''' (trans_detail) of each transaction of the type, its amount sAmtCol; the temp tables of its list tabs
     ''' (the code tab iCodeTab), the numbered steps that its columns name in their SQLStatement (iSteps the
     ''' last; numbered as the payments report numbers them, moved by aiShift), its filter fields and the final
-    ''' select. sExtraCols declares the work table's columns that only the report's own steps fill.
+    ''' select. sExtraCols declares the work table's columns that only the report's own steps fill; sAmtExpr is
+    ''' the line item's amount where it is not trans_detail's column of that name.
     ''' </summary>
-    Friend Sub SetupLineItemTrans(ByVal sType As String, ByVal sAmtCol As String, ByVal iCodeTab As Short, ByVal iSteps As Short, ByVal aiShift() As Short, ByVal sExtraCols As String)
+    Friend Sub SetupLineItemTrans(ByVal sType As String, ByVal sAmtCol As String, ByVal iCodeTab As Short, ByVal iSteps As Short, ByVal aiShift() As Short, ByVal sExtraCols As String, Optional ByVal sAmtExpr As String = "")
         Dim i As Short
         Dim sSQL As String
         Dim sToday As String = gcODBC.DBGetDateTime("YYYYMMDD")
@@ -181,7 +182,7 @@ Friend Module modLineItemTransSql
             "icd9cm_code_desc_3, icd9cm_code_desc_4, invoice_desc_1, invoice_desc_2, ch_notes, revenue_description, value_code, occur_code, outsource_ind, outsource_date, " &
             "outsource_agency_id, location_id, rendering_provider_id, midlevel_id, chg_referring_id, place_of_service, batch_description, ent_batch_nbr, ent_batch_date, trans_batch_category_id"
         Dim sSelect As String = "SELECT td.practice_id, td.trans_id, td.charge_id, td.source_id, td.source_type, t.post_date, td.post_ind, t.closing_date, t.override_closing_date, t.batch_date, t.batch_nbr, " &
-            "t.tracking_desc_40, t.transaction_notes, t.person_id, t.insured_person_id, t.approved_amt, td.allowed_amt, t.tran_date, t.tran_code_id, t.source, td." & sAmtCol & ", td.trans_status, td.reason_codes_display_only, " &
+            "t.tracking_desc_40, t.transaction_notes, t.person_id, t.insured_person_id, t.approved_amt, td.allowed_amt, t.tran_date, t.tran_code_id, t.source, " & IIf(sAmtExpr = "", "td." & sAmtCol, sAmtExpr).ToString() & ", td.trans_status, td.reason_codes_display_only, " &
             "td.deduct_amt, t.create_timestamp, t.created_by, t.modify_timestamp, t.modified_by, c.amt, c.begin_date_of_service, c.cpt4_code_id, c.service_item_lib_id, c.service_item_id, " &
             "c.cob1_amt, c.cob2_amt, c.cob3_amt, c.pat_amt, c.unit_price, c.quantity, c.icd9cm_code_id, c.icd9cm_code_id_2, c.icd9cm_code_id_3, c.icd9cm_code_id_4, c.icd9cm_code_desc, c.icd9cm_code_desc_2, " &
             "c.icd9cm_code_desc_3, c.icd9cm_code_desc_4, c.invoice_desc_1, c.invoice_desc_2, c.note, c.revenue_description, c.value_code, c.occur_code, c.outsource_ind, c.outsource_date, " &

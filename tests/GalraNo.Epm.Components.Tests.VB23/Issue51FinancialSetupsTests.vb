@@ -28,16 +28,17 @@ Public Class Issue51FinancialSetupsTests
             Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, amt, pat_amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, @p5, 0, '2025-03-05', 'U')",
                  New Guid("f" & New String(CStr(c(0))(0), 7) & "-0000-0000-0000-000000009551"), Practice, New Guid(Visit), New Guid(Cora), New Guid(CStr(c(1))), c(2))
         Next
-        ' Payment 1 and adjustment 4 (March, on Dr Gamma's charge) are the ones the filters leave: payment 2 and
-        ' adjustment 5 are on Dr Delta's charge, payment 3 and adjustment 6 are posted in April.
+        ' Payment 1, adjustment 4 and refund 7 (March, on Dr Gamma's charge) are the ones the filters leave: payment 2,
+        ' adjustment 5 and refund 8 are on Dr Delta's charge, payment 3, adjustment 6 and refund 9 are posted in April.
         For Each p In {New Object() {"1", "1", "2025-03-10", -60, "C"}, New Object() {"2", "2", "2025-03-12", -30, "C"}, New Object() {"3", "1", "2025-04-20", -10, "C"},
-                       New Object() {"4", "1", "2025-03-11", -15, "A"}, New Object() {"5", "2", "2025-03-12", -5, "A"}, New Object() {"6", "1", "2025-04-21", -2, "A"}}
+                       New Object() {"4", "1", "2025-03-11", -15, "A"}, New Object() {"5", "2", "2025-03-12", -5, "A"}, New Object() {"6", "1", "2025-04-21", -2, "A"},
+                       New Object() {"7", "1", "2025-03-13", 20, "R"}, New Object() {"8", "2", "2025-03-13", 7, "R"}, New Object() {"9", "1", "2025-04-22", 3, "R"}}
             Dim n = CStr(p(0))
             Dim trans = New Guid("d" & New String(n(0), 7) & "-0000-0000-0000-000000009551")
-            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, batch_nbr, batch_date, person_id, insured_person_id, payer_id, tran_date, type, tran_amt, source, post_ind, post_date, tracking_desc_40, created_by) " &
-                 "VALUES (@p0, @p1, @p2, 'V', '0001', @p3, @p4, @p4, @p5, @p3, @p8, @p6, 'T', 'Y', @p3, @p7, 9551)",
-                 trans, Practice, New Guid(Visit), CDate(p(2)), New Guid(Cora), New Guid(Payer), p(3), "Tran " & n, p(4))
-            Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, " & If(CStr(p(4)) = "C", "paid_amt", "adj_amt") & ", post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
+            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, batch_nbr, batch_date, person_id, insured_person_id, payer_id, tran_date, type, tran_amt, source, post_ind, post_date, tracking_desc_40, created_by, refund_to_name) " &
+                 "VALUES (@p0, @p1, @p2, 'V', '0001', @p3, @p4, @p4, @p5, @p3, @p8, @p6, 'T', 'Y', @p3, @p7, 9551, @p9)",
+                 trans, Practice, New Guid(Visit), CDate(p(2)), New Guid(Cora), New Guid(Payer), p(3), "Tran " & n, p(4), If(CStr(p(4)) = "R", "Acme Refunds", Nothing))
+            Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, " & If(CStr(p(4)) = "A", "adj_amt", "paid_amt") & ", post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
                  trans, New Guid("f" & New String(CStr(p(1))(0), 7) & "-0000-0000-0000-000000009551"), Practice, New Guid(Visit), p(3))
         Next
         Session(Practice, Enterprise)
@@ -113,6 +114,17 @@ Public Class Issue51FinancialSetupsTests
         Assert.Equal("Gil Gamma", row(report.Columns.IndexOf("Rendering")))
         Assert.Equal("$100.00", row(report.Columns.IndexOf("Billed Amt")))
         Assert.Contains("60.00", row(report.Columns.IndexOf("Pay Amt")))
+    End Sub
+
+    ' Refunds: the same filters leave refund 7's line item, with its amount and the name the refund is made to.
+    <Fact>
+    Public Sub RefundsNarrowedByPostDatesAndAPickedRenderingProvider()
+        Dim report = RunReport(AddressOf modReportListings.MMRptRefunds, AddressOf MarchAndGamma, dialog:=Take(Gamma))
+        Assert.Empty(report.Messages)
+        Assert.Equal({"Tran 7"}, report.Column("Track Desc").Where(Function(v) v <> "").ToArray())
+        Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("Track Desc")) = "Tran 7")
+        Assert.Equal("Collect, Cora", row(report.Columns.IndexOf("Name")))
+        Assert.Contains("20.00", row(report.Columns.IndexOf("Ref Amt")))
     End Sub
 
 End Class
