@@ -78,3 +78,113 @@ CREATE TABLE IF NOT EXISTS vendor_ext (
     ud_field9     varchar(50),
     ud_field10    varchar(50)
 );
+
+-- The encounters listing (243 modEncounter): an encounter's UB-92 specific fields.
+CREATE TABLE IF NOT EXISTS encounters_ud_specific (
+    practice_id varchar(4),
+    enc_id      uuid,
+    person_id   uuid,
+    ub92_bill_class varchar(10),
+    ub92_cond_code_24 varchar(10),
+    ub92_cond_code_25 varchar(10),
+    ub92_cond_code_26 varchar(10),
+    ub92_cond_code_27 varchar(10),
+    ub92_cond_code_28 varchar(10),
+    ub92_cond_code_29 varchar(10),
+    ub92_cond_code_30 varchar(10),
+    ub92_frequency varchar(10),
+    ub92_hold_date varchar(8),
+    ub92_occur_code_32a varchar(10),
+    ub92_occur_code_32b varchar(10),
+    ub92_occur_code_33a varchar(10),
+    ub92_occur_code_33b varchar(10),
+    ub92_occur_code_34a varchar(10),
+    ub92_occur_code_34b varchar(10),
+    ub92_occur_code_35a varchar(10),
+    ub92_occur_code_35b varchar(10),
+    ub92_occur_date_32a varchar(8),
+    ub92_occur_date_32b varchar(8),
+    ub92_occur_date_33a varchar(8),
+    ub92_occur_date_33b varchar(8),
+    ub92_occur_date_34a varchar(8),
+    ub92_occur_date_34b varchar(8),
+    ub92_occur_date_35a varchar(8),
+    ub92_occur_date_35b varchar(8),
+    ub92_source_of_admission varchar(10),
+    ub92_type_of_facility varchar(10),
+    ub92_value_amt_39a numeric(19,2),
+    ub92_value_amt_39b numeric(19,2),
+    ub92_value_amt_39c numeric(19,2),
+    ub92_value_amt_39d numeric(19,2),
+    ub92_value_amt_40a numeric(19,2),
+    ub92_value_amt_40b numeric(19,2),
+    ub92_value_amt_40c numeric(19,2),
+    ub92_value_amt_40d numeric(19,2),
+    ub92_value_amt_41a numeric(19,2),
+    ub92_value_amt_41b numeric(19,2),
+    ub92_value_amt_41c numeric(19,2),
+    ub92_value_amt_41d numeric(19,2),
+    ub92_value_code_39a varchar(10),
+    ub92_value_code_39b varchar(10),
+    ub92_value_code_39c varchar(10),
+    ub92_value_code_39d varchar(10),
+    ub92_value_code_40a varchar(10),
+    ub92_value_code_40b varchar(10),
+    ub92_value_code_40c varchar(10),
+    ub92_value_code_40d varchar(10),
+    ub92_value_code_41a varchar(10),
+    ub92_value_code_41b varchar(10),
+    ub92_value_code_41c varchar(10),
+    ub92_value_code_41d varchar(10)
+);
+-- Its fifty user-defined specific fields.
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific1 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific2 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific3 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific4 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific5 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific6 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific7 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific8 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific9 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific10 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific11 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific12 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific13 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific14 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific15 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific16 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific17 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific18 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific19 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific20 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific21 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific22 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific23 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific24 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific25 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific26 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific27 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific28 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific29 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific30 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific31 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific32 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific33 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific34 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific35 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific36 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific37 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific38 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific39 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific40 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific41 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific42 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific43 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific44 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific45 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific46 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific47 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific48 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific49 varchar(40);
+ALTER TABLE encounters_ud_specific ADD COLUMN IF NOT EXISTS ud_specific50 varchar(40);

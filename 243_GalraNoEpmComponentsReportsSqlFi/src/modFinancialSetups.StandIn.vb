@@ -32,10 +32,6 @@ Module modFinancialSetupsStandIn
         NotAvailable("reason codes by line item")
     End Sub
 
-    Public Sub NGSetupEncountersCols(ByVal sTitle As String)
-        NotAvailable("encounters (its columns)")
-    End Sub
-
 End Module
 
 Namespace Global.GalraNo.Epm.Components.Reports

@@ -61,11 +61,4 @@ Public Class FinancialReportTests
         Next
     End Sub
 
-    ' A report whose setup no part holds stops with its own error.
-    <Fact>
-    Public Sub PaymentsReportIsNotAvailable()
-        Dim ex = Assert.Throws(Of NotSupportedException)(Sub() NewReports().MMRptPayments())
-        Assert.Contains("payments", ex.Message)
-    End Sub
-
 End Class

@@ -21,7 +21,7 @@ Public Class Issue51FinancialSetupsTests
         Exec("INSERT INTO patient (enterprise_id, practice_id, person_id, med_rec_nbr) VALUES (@p0, @p1, @p2, '000000955101')", Enterprise, Practice, Cora)
         Exec("INSERT INTO provider_mstr (provider_id, description, last_name, first_name, delete_ind) VALUES (@p0, 'Dr Gamma', 'Gamma', 'Gil', 'N'), (@p1, 'Dr Delta', 'Delta', 'Dee', 'N')", Gamma, Delta)
         Exec("INSERT INTO payer_mstr (payer_id, payer_name, delete_ind) VALUES (@p0, 'Acme Health', 'N')", Payer)
-        Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, billable_timestamp, rendering_provider_id) VALUES (@p0, @p1, 955101, 'B', @p2, '2025-03-05 09:00', @p3)",
+        Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, billable_timestamp, rendering_provider_id, billable_ind) VALUES (@p0, @p1, 955101, 'B', @p2, '2025-03-05 09:00', @p3, 'Y')",
              Visit, Practice, Cora, UCase(Gamma))
         ' Charge 1 is Dr Gamma's, charge 2 Dr Delta's, both of the one encounter.
         For Each c In {New Object() {"1", Gamma, 100}, New Object() {"2", Delta, 80}}
@@ -125,6 +125,21 @@ Public Class Issue51FinancialSetupsTests
         Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("Track Desc")) = "Tran 7")
         Assert.Equal("Collect, Cora", row(report.Columns.IndexOf("Name")))
         Assert.Contains("20.00", row(report.Columns.IndexOf("Ref Amt")))
+    End Sub
+
+    ' Encounters listing: encounters of March 2025 with Dr Gamma picked on the Rendering tab leave encounter 955101 (Dr
+    ' Delta's encounter 955102 and Dr Gamma's April encounter 955103 stay out), in its columns.
+    <Fact>
+    Public Sub EncountersListingNarrowedByDatesAndAPickedRenderingProvider()
+        Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, billable_timestamp, rendering_provider_id, billable_ind) VALUES " &
+             "('e2222222-0000-0000-0000-000000009551', @p0, 955102, 'B', @p1, '2025-03-06 09:00', @p2, 'Y'), ('e3333333-0000-0000-0000-000000009551', @p0, 955103, 'B', @p1, '2025-04-06 09:00', @p3, 'Y')",
+             Practice, Cora, UCase(Delta), UCase(Gamma))
+        Dim report = RunReport(Sub() modReportListings.MMRptEncounters("Encounters Listing", "('B')", 1), AddressOf MarchAndGamma, dialog:=Take(Gamma))
+        Assert.Empty(report.Messages)
+        Assert.Equal({"955101"}, report.Column("Encounter").Where(Function(v) v <> "").ToArray())
+        Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("Encounter")) = "955101")
+        Assert.Equal("Collect", row(report.Columns.IndexOf("Last Name")))
+        Assert.Equal("03/05/2025", row(report.Columns.IndexOf("Enc Date")))
     End Sub
 
 End Class
