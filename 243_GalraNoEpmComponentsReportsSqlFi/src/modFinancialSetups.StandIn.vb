@@ -1,7 +1,8 @@
-' Stand-in for the report setups that MITAREXFinancialRpts (and modEncounter's encounter report, for
-' its columns) calls and that no part holds: their SQL statements, temp tables and columns are given
-' nowhere, so each stops with an error that the report listing (129) shows, as 082's general
-' statements setup does, instead of handing the designer an empty or made-up report.
+' Stand-in for the report setups that MITAREXFinancialRpts calls and whose SQL statements and temp
+' tables no part holds (the monthly transaction summary and detail reports, reason codes by line item,
+' transactions by encounter payer and collection receivable): each stops with an error that the report
+' listing (129) shows, as 082's general statements setup does, instead of handing the designer an empty
+' or made-up report.
 Module modFinancialSetupsStandIn
 
     Private Sub NotAvailable(ByVal sSetup As String)
