@@ -1,7 +1,8 @@
-' Stand-in for the report setups that MITAREXFinancialRpts (and modEncounter's encounter report, for
-' its columns) calls and that no part holds: their SQL statements, temp tables and columns are given
-' nowhere, so each stops with an error that the report listing (129) shows, as 082's general
-' statements setup does, instead of handing the designer an empty or made-up report.
+' Stand-in for the report setups that MITAREXFinancialRpts calls and whose SQL statements and temp
+' tables no part holds (the monthly transaction summary and detail reports, reason codes by line item,
+' transactions by encounter payer and collection receivable): each stops with an error that the report
+' listing (129) shows, as 082's general statements setup does, instead of handing the designer an empty
+' or made-up report.
 Module modFinancialSetupsStandIn
 
     Private Sub NotAvailable(ByVal sSetup As String)
@@ -20,20 +21,8 @@ Module modFinancialSetupsStandIn
         NotAvailable("monthly transaction summary by primary payer")
     End Sub
 
-    Public Sub NGSetupPayments()
-        NotAvailable("payments")
-    End Sub
-
-    Public Sub NGSetupRefunds()
-        NotAvailable("refunds")
-    End Sub
-
     Public Sub NGSetupTransactionEncounterPayer(ByVal sType As String)
         NotAvailable("transactions by encounter payer")
-    End Sub
-
-    Public Sub NGSetupAdjustments()
-        NotAvailable("adjustments")
     End Sub
 
     Public Sub NGSetupCollectionReceivable(ByVal bPrimaryPayer As Boolean, ByVal sReportName As String)
@@ -43,18 +32,6 @@ Module modFinancialSetupsStandIn
     Public Sub NGSetupReasonCodesByLineItem(ByVal sType As String)
         NotAvailable("reason codes by line item")
     End Sub
-
-    Public Sub NGSetupEncountersCols(ByVal sTitle As String)
-        NotAvailable("encounters (its columns)")
-    End Sub
-
-    ' The statements of the refunds setup above that its columns (modRefunds) name: the setup is held
-    ' nowhere, so the numbers only keep the three payers' statements apart.
-    Friend Enum ReportSource As Short
-        Encounter_Insurance1 = 24391
-        Encounter_Insurance2 = 24392
-        Encounter_Insurance3 = 24393
-    End Enum
 
 End Module
 
