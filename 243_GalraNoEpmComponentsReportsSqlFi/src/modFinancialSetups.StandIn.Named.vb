@@ -14,9 +14,6 @@ Module modFinancialSetupsNamedStandIn
         NotAvailable("anesthesia concurrency audit log")
     End Sub
 
-    Public Sub NGSetupCharges(ByVal reportType As String)
-        NotAvailable("charges")
-    End Sub
 
     Public Sub NGSetupContractualAnalysis()
         NotAvailable("contractual analysis")

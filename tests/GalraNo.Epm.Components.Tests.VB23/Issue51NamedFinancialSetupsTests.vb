@@ -1,0 +1,95 @@
+Imports GalraNo.Epm.Shared
+
+' Issue 51 (1b): the financial report setups (243) of which the first commit held only the call and the name, each from
+' 129's listing through the filter screen (229) to the designer's rows (010), on rows of this class's practice,
+' narrowed by a date range and an item picked on a filter tab.
+Public Class Issue51NamedFinancialSetupsTests
+    Implements IDisposable
+
+    Private Const Practice As String = "9511"
+    Private Const Enterprise As String = "95101"
+    Private Const Gamma As String = "a1111111-0000-0000-0000-000000009511"
+    Private Const Delta As String = "a2222222-0000-0000-0000-000000009511"
+    Private Const North As String = "b1111111-0000-0000-0000-000000009511"
+    Private Const Cora As String = "c1111111-0000-0000-0000-000000009511"
+
+    Public Sub New()
+        Clean()
+        Exec("INSERT INTO person (enterprise_id, practice_id, person_id, person_nbr, last_name, first_name) VALUES (@p0, @p1, @p2, '951101', 'Collect', 'Cora')", Enterprise, Practice, New Guid(Cora))
+        Exec("INSERT INTO provider_mstr (provider_id, description, last_name, first_name, delete_ind) VALUES (@p0, 'Dr Gamma', 'Gamma', 'Gil', 'N'), (@p1, 'Dr Delta', 'Delta', 'Dee', 'N')", Gamma, Delta)
+        Exec("INSERT INTO location_mstr (location_id, location_name, delete_ind) VALUES (@p0, 'North Clinic', 'N')", North)
+        Exec("INSERT INTO practice_location_xref (practice_id, location_id) VALUES (@p0, @p1)", Practice, North)
+        Session(Practice, Enterprise)
+    End Sub
+
+    Private Sub Clean()
+        For Each table In {"trans_detail", "transactions", "charges", "patient_encounter", "patient", "person", "practice_location_xref"}
+            Exec("DELETE FROM " & table & " WHERE practice_id = @p0", Practice)
+        Next
+        Exec("DELETE FROM provider_mstr WHERE provider_id IN (@p0, @p1)", Gamma, Delta)
+        Exec("DELETE FROM location_mstr WHERE location_id = @p0", North)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Clean()
+        EndSession(Practice, Enterprise)
+    End Sub
+
+    ''' <summary>An encounter of Cora's with one charge of the provider on the date of service given.</summary>
+    Private Sub Charge(ByVal n As Integer, ByVal provider As String, ByVal serviceDate As String, ByVal amount As Decimal)
+        Dim encounter = New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511")
+        Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, location_id, rendering_provider_id, billable_timestamp) VALUES (@p0, @p1, @p2, 'B', @p3, @p4, @p5, @p6)",
+             encounter, Practice, 951100 + n, New Guid(Cora), New Guid(North), UCase(provider), CDate(serviceDate))
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, location_id, rendering_id, service_item_id, cpt4_code_id, quantity, amt, pat_amt, status, begin_date_of_service, closing_date, created_by) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, @p5, 'OV1', '99213', 1, @p6, @p6, 'U', @p7, @p7, @p8)",
+             New Guid("f" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, encounter, New Guid(Cora), New Guid(North), New Guid(provider), amount, CDate(serviceDate), CInt(Practice))
+    End Sub
+
+    ''' <summary>Sets the filter screen's date filter of that index to a custom range.</summary>
+    Private Shared Sub DateRange(ByVal filter As Form, ByVal index As Short, ByVal from As String, ByVal [to] As String)
+        Dim f As Object = filter
+        Dim cbo As Object = f.cboFilterDate(index)
+        For j As Integer = 0 To CInt(cbo.ListCount) - 1
+            If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
+        Next
+        f.txtFilterStartDate(index).CtlText = from
+        f.txtFilterEndDate(index).CtlText = [to]
+    End Sub
+
+    ''' <summary>Picks the item of that id in the report search that a filter tab's button opens.</summary>
+    Private Shared Function Pick(ByVal id As String) As Action(Of Form)
+        Return Sub(search)
+                   Dim items As Object = UiDriver.Find(Of Control)(search, "lstAvailable")
+                   Dim picked As Integer = -1
+                   For i As Integer = 0 To CInt(items.ListCount) - 1
+                       items.Selected(i) = False
+                       If LCase(CStr(items.TextMatrix(i, 0))) = id Then picked = i
+                   Next
+                   items.Selected(picked) = True
+                   CObj(UiDriver.Find(Of Control)(search, "cmdAdd")).PerformClick()
+                   UiDriver.Find(Of Button)(search, "cmdOK").PerformClick()
+               End Sub
+    End Function
+
+    ' Charges: March 2025 and Dr Gamma picked on the rendering tab leave encounter 951101's charge (Dr Delta's charge
+    ' and Dr Gamma's April charge stay out), with its location, patient and service item.
+    <Fact>
+    Public Sub ChargesNarrowedByServiceDatesAndAPickedProvider()
+        Charge(1, Gamma, "2025-03-10", 100D)
+        Charge(2, Delta, "2025-03-12", 80D)
+        Charge(3, Gamma, "2025-04-20", 60D)
+        Dim report = RunReport(Sub() modReportListings.MMRptCharges(),
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Gamma))
+        Assert.Empty(report.Messages)
+        Assert.Equal({"951101"}, report.Column("E/I").Where(Function(v) v <> "").ToList())
+        Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("E/I")) = "951101")
+        Assert.Equal("North Clinic", row(report.Columns.IndexOf("Loc Name")))
+        Assert.Equal("Dr Gamma", row(report.Columns.IndexOf("Rendering")))
+        Assert.Equal("Collect, Cora", row(report.Columns.IndexOf("Pat Name")))
+        Assert.Equal("03/10/2025", row(report.Columns.IndexOf("Dt of Svc")))
+        Assert.Equal("$100.00", row(report.Columns.IndexOf("Chg Amt")))
+    End Sub
+
+End Class
