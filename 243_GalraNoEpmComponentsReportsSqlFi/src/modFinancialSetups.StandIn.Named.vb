@@ -19,13 +19,7 @@ Module modFinancialSetupsNamedStandIn
         NotAvailable("contractual analysis")
     End Sub
 
-    Public Sub NGSetupInsuranceDetail()
-        NotAvailable("insurance detail")
-    End Sub
 
-    Public Sub NGSetupInsuranceSummary()
-        NotAvailable("insurance summary")
-    End Sub
 
     Public Sub NGSetupMonthlySIMAmountTransactions(ByVal bAmount As Boolean)
         NotAvailable("monthly SIM transactions")

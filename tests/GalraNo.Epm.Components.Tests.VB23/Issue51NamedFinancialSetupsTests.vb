@@ -12,6 +12,8 @@ Public Class Issue51NamedFinancialSetupsTests
     Private Const Delta As String = "a2222222-0000-0000-0000-000000009511"
     Private Const North As String = "b1111111-0000-0000-0000-000000009511"
     Private Const Cora As String = "c1111111-0000-0000-0000-000000009511"
+    Private Const Acme As String = "d1111111-0000-0000-0000-000000009511"
+    Private Const Best As String = "d2222222-0000-0000-0000-000000009511"
 
     Public Sub New()
         Clean()
@@ -19,6 +21,7 @@ Public Class Issue51NamedFinancialSetupsTests
         Exec("INSERT INTO provider_mstr (provider_id, description, last_name, first_name, delete_ind) VALUES (@p0, 'Dr Gamma', 'Gamma', 'Gil', 'N'), (@p1, 'Dr Delta', 'Delta', 'Dee', 'N')", Gamma, Delta)
         Exec("INSERT INTO location_mstr (location_id, location_name, delete_ind) VALUES (@p0, 'North Clinic', 'N')", North)
         Exec("INSERT INTO practice_location_xref (practice_id, location_id) VALUES (@p0, @p1)", Practice, North)
+        Exec("INSERT INTO payer_mstr (payer_id, payer_name, delete_ind) VALUES (@p0, 'Acme Health', 'N'), (@p1, 'Best Care', 'N')", Acme, Best)
         Session(Practice, Enterprise)
     End Sub
 
@@ -28,6 +31,7 @@ Public Class Issue51NamedFinancialSetupsTests
         Next
         Exec("DELETE FROM provider_mstr WHERE provider_id IN (@p0, @p1)", Gamma, Delta)
         Exec("DELETE FROM location_mstr WHERE location_id = @p0", North)
+        Exec("DELETE FROM payer_mstr WHERE payer_id IN (@p0, @p1)", Acme, Best)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -42,6 +46,17 @@ Public Class Issue51NamedFinancialSetupsTests
              encounter, Practice, 951100 + n, New Guid(Cora), New Guid(North), UCase(provider), CDate(serviceDate))
         Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, location_id, rendering_id, service_item_id, cpt4_code_id, quantity, amt, pat_amt, status, begin_date_of_service, closing_date, created_by) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, @p5, 'OV1', '99213', 1, @p6, @p6, 'U', @p7, @p7, @p8)",
              New Guid("f" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, encounter, New Guid(Cora), New Guid(North), New Guid(provider), amount, CDate(serviceDate), CInt(Practice))
+    End Sub
+
+    ''' <summary>Encounters billed to a primary payer, each with a charge whose insurance owes the amount given.</summary>
+    Private Sub InsuranceOwes()
+        For Each e In {New Object() {4, Acme, "2025-03-10", 70D}, New Object() {5, Acme, "2025-03-20", 30D},
+                       New Object() {6, Best, "2025-03-15", 50D}, New Object() {7, Acme, "2025-04-02", 90D}}
+            Dim n = CInt(e(0))
+            Charge(n, Gamma, CStr(e(2)), 100D)
+            Exec("UPDATE charges SET cob1_amt = @p0, pat_amt = 100 - @p0 WHERE source_id = @p1", e(3), New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"))
+            Exec("UPDATE patient_encounter SET cob1_payer_id = @p0 WHERE enc_nbr = @p1", New Guid(CStr(e(1))), 951100 + n)
+        Next
     End Sub
 
     ''' <summary>Sets the filter screen's date filter of that index to a custom range.</summary>
@@ -90,6 +105,41 @@ Public Class Issue51NamedFinancialSetupsTests
         Assert.Equal("Collect, Cora", row(report.Columns.IndexOf("Pat Name")))
         Assert.Equal("03/10/2025", row(report.Columns.IndexOf("Dt of Svc")))
         Assert.Equal("$100.00", row(report.Columns.IndexOf("Chg Amt")))
+    End Sub
+
+    ' Collections insurance detail: March 2025 and Acme picked on the payer tab leave Acme's two March encounters with
+    ' what the insurance and the patient owe (Best Care's and April's stay out).
+    <Fact>
+    Public Sub InsuranceDetailNarrowedByBillableDatesAndAPickedPayer()
+        InsuranceOwes()
+        Dim report = RunReport(AddressOf modReportListings.MMRptInsuranceDetail,
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Acme))
+        Assert.Empty(report.Messages)
+        Dim rows = report.Rows.Where(Function(r) r(report.Columns.IndexOf("Encounter")) <> "").ToList()
+        Assert.Equal({"951104", "951105"}, rows.Select(Function(r) r(report.Columns.IndexOf("Encounter"))))
+        Assert.All(rows, Sub(r) Assert.Equal("Acme Health", r(report.Columns.IndexOf("Payer Name"))))
+        Assert.Equal({"$70.00", "$30.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("Ins Bal"))))
+        Assert.Equal({"$30.00", "$70.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("Pat Bal"))))
+        Assert.Equal("03/10/2025", rows(0)(report.Columns.IndexOf("Bill Dt")))
+    End Sub
+
+    ' Collections insurance summary: the same narrowing gives one row for Acme, its two encounters and their balances.
+    <Fact>
+    Public Sub InsuranceSummaryNarrowedByBillableDatesAndAPickedPayer()
+        InsuranceOwes()
+        Dim report = RunReport(AddressOf modReportListings.MMRptInsuranceSummary,
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Acme))
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Payer Name")) = "Acme Health")
+        Assert.Equal("2", row(report.Columns.IndexOf("Enc Count")))
+        Assert.Equal("$100.00", row(report.Columns.IndexOf("Ins Bal")))
+        Assert.DoesNotContain("Best Care", report.Column("Payer Name"))
     End Sub
 
 End Class
