@@ -25,9 +25,6 @@ Module modFinancialSetupsNamedStandIn
         NotAvailable("monthly SIM transactions")
     End Sub
 
-    Public Sub NGSetupMonthlyTransDetail()
-        NotAvailable("monthly transaction detail")
-    End Sub
 
     Public Sub NGSetupMonthlyChangeInAR(ByVal bPrimaryPayer As Boolean, ByVal bEncRate As Boolean)
         NotAvailable("monthly change in A/R")

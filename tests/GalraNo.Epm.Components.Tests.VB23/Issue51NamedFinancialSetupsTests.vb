@@ -14,6 +14,7 @@ Public Class Issue51NamedFinancialSetupsTests
     Private Const Cora As String = "c1111111-0000-0000-0000-000000009511"
     Private Const Acme As String = "d1111111-0000-0000-0000-000000009511"
     Private Const Best As String = "d2222222-0000-0000-0000-000000009511"
+    Private Const InsPayment As String = "a9999999-0000-0000-0000-000000009511"
 
     Public Sub New()
         Clean()
@@ -32,6 +33,7 @@ Public Class Issue51NamedFinancialSetupsTests
         Exec("DELETE FROM provider_mstr WHERE provider_id IN (@p0, @p1)", Gamma, Delta)
         Exec("DELETE FROM location_mstr WHERE location_id = @p0", North)
         Exec("DELETE FROM payer_mstr WHERE payer_id IN (@p0, @p1)", Acme, Best)
+        Exec("DELETE FROM tran_code_mstr WHERE tran_code_id = @p0", New Guid(InsPayment))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -57,6 +59,12 @@ Public Class Issue51NamedFinancialSetupsTests
             Exec("UPDATE charges SET cob1_amt = @p0, pat_amt = 100 - @p0 WHERE source_id = @p1", e(3), New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"))
             Exec("UPDATE patient_encounter SET cob1_payer_id = @p0 WHERE enc_nbr = @p1", New Guid(CStr(e(1))), 951100 + n)
         Next
+    End Sub
+
+    ''' <summary>A posted payment of the payer on the encounter of that number, posted on the date given.</summary>
+    Private Sub Payment(ByVal n As Integer, ByVal payer As String, ByVal postDate As String, ByVal amount As Decimal)
+        Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_code_id, tran_amt, post_ind, post_date, tran_date, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'C', @p5, @p6, 'Y', @p7, @p7, @p7)",
+             New Guid("9" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), New Guid(Cora), New Guid(payer), New Guid(InsPayment), amount, CDate(postDate))
     End Sub
 
     ''' <summary>Sets the filter screen's date filter of that index to a custom range.</summary>
@@ -140,6 +148,31 @@ Public Class Issue51NamedFinancialSetupsTests
         Assert.Equal("2", row(report.Columns.IndexOf("Enc Count")))
         Assert.Equal("$100.00", row(report.Columns.IndexOf("Ins Bal")))
         Assert.DoesNotContain("Best Care", report.Column("Payer Name"))
+    End Sub
+
+    ' Monthly transaction detail: posted in March 2025 and Acme picked on the payer tab leave Acme's March payment under
+    ' its transaction code with its encounter (Best Care's March payment and Acme's April one stay out).
+    <Fact>
+    Public Sub MonthlyTransactionDetailNarrowedByPostDatesAndAPickedPayer()
+        Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, delete_ind) VALUES (@p0, 'Insurance Payment 9511', 'C', 'N')", New Guid(InsPayment))
+        For n As Integer = 1 To 3
+            Charge(n, Gamma, "2025-03-0" & n, 100D)
+        Next
+        Payment(1, Acme, "2025-03-11", -60D)
+        Payment(2, Best, "2025-03-12", -40D)
+        Payment(3, Acme, "2025-04-05", -20D)
+        Dim report = RunReport(AddressOf modReportListings.MMRptMonthlyTransDetail,
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Acme))
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Encounter")) <> "")
+        Assert.Equal("951101", row(report.Columns.IndexOf("Encounter")))
+        Assert.Equal("Insurance Payment 9511", row(report.Columns.IndexOf("Tran Code")))
+        Assert.Equal("Acme Health", row(report.Columns.IndexOf("Payer Name")))
+        Assert.Equal("03/11/2025", row(report.Columns.IndexOf("Post Date")))
+        Assert.Equal("-$60.00", row(report.Columns.IndexOf("Tran Amt")))
     End Sub
 
 End Class
