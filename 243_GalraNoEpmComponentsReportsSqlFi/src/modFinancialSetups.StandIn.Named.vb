@@ -6,9 +6,6 @@ Module modFinancialSetupsNamedStandIn
         Throw New NotSupportedException("The " & sSetup & " report definition is not available.")
     End Sub
 
-    Public Sub NGSetupAgingCategoriesLineItem()
-        NotAvailable("aging categories by line item")
-    End Sub
 
     Public Sub NGSetupAnesthesiaConcurrencyAuditLog()
         NotAvailable("anesthesia concurrency audit log")
@@ -30,9 +27,6 @@ Module modFinancialSetupsNamedStandIn
         NotAvailable("monthly change in A/R")
     End Sub
 
-    Public Sub NGSetupAgingCategoryByEncounter()
-        NotAvailable("aging categories by encounter")
-    End Sub
 
     Public Sub NGSetupProviderProdRVU()
         NotAvailable("provider productivity RVU")

@@ -65,6 +65,8 @@ Public Class Issue51NamedFinancialSetupsTests
     Private Sub Payment(ByVal n As Integer, ByVal payer As String, ByVal postDate As String, ByVal amount As Decimal)
         Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_code_id, tran_amt, post_ind, post_date, tran_date, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'C', @p5, @p6, 'Y', @p7, @p7, @p7)",
              New Guid("9" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), New Guid(Cora), New Guid(payer), New Guid(InsPayment), amount, CDate(postDate))
+        Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, paid_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
+             New Guid("9" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), New Guid("f" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), amount)
     End Sub
 
     ''' <summary>Sets the filter screen's date filter of that index to a custom range.</summary>
@@ -76,6 +78,16 @@ Public Class Issue51NamedFinancialSetupsTests
         Next
         f.txtFilterStartDate(index).CtlText = from
         f.txtFilterEndDate(index).CtlText = [to]
+    End Sub
+
+    ''' <summary>Sets the filter screen's as-of date (its first single date).</summary>
+    Private Shared Sub AsOf(ByVal filter As Form, ByVal [date] As String)
+        Dim f As Object = filter
+        Dim cbo As Object = f.cboFilterSingleDate(0S)
+        For j As Integer = 0 To CInt(cbo.ListCount) - 1
+            If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
+        Next
+        f.txtSingleDate(0S).CtlText = [date]
     End Sub
 
     ''' <summary>Picks the item of that id in the report search that a filter tab's button opens.</summary>
@@ -173,6 +185,53 @@ Public Class Issue51NamedFinancialSetupsTests
         Assert.Equal("Acme Health", row(report.Columns.IndexOf("Payer Name")))
         Assert.Equal("03/11/2025", row(report.Columns.IndexOf("Post Date")))
         Assert.Equal("-$60.00", row(report.Columns.IndexOf("Tran Amt")))
+    End Sub
+
+    ''' <summary>Charges aged as of 03/31/2025: Dr Gamma's of 03/10 (100.00, 60.00 paid on 03/20) and of 01/15 (80.00, paid
+    ''' on 04/05, after the as-of date), Dr Delta's of 03/12 and Dr Gamma's of 04/10 (processed after the as-of date).</summary>
+    Private Sub AgedCharges()
+        Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, delete_ind) VALUES (@p0, 'Insurance Payment 9511', 'C', 'N')", New Guid(InsPayment))
+        Charge(1, Gamma, "2025-03-10", 100D)
+        Charge(2, Delta, "2025-03-12", 50D)
+        Charge(3, Gamma, "2025-01-15", 80D)
+        Charge(4, Gamma, "2025-04-10", 70D)
+        Payment(1, Acme, "2025-03-20", -60D)
+        Payment(3, Acme, "2025-04-05", -80D)
+    End Sub
+
+    ' Aging by line item: as of 03/31/2025 and Dr Gamma picked, the 03/10 charge's 40.00 left is 21 days old (0-30) and
+    ' the 01/15 charge's 80.00 is 75 days old (61-90).
+    <Fact>
+    Public Sub AgingByLineItemAsOfADateAndAPickedProvider()
+        AgedCharges()
+        Dim report = RunReport(AddressOf modReportListings.MMRptAgingCategories,
+                               Sub(filter)
+                                   AsOf(filter, "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Gamma))
+        Assert.Empty(report.Messages)
+        Dim rows = report.Rows.Where(Function(r) r(report.Columns.IndexOf("E/I")) <> "").ToList()
+        Assert.Equal({"951101", "951103"}, rows.Select(Function(r) r(report.Columns.IndexOf("E/I"))))
+        Assert.Equal({"$40.00", "$80.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("Ln Itm Amt"))))
+        Assert.Equal({"$40.00", ""}, rows.Select(Function(r) r(report.Columns.IndexOf("0-30"))))
+        Assert.Equal({"", "$80.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("61-90"))))
+        Assert.Equal("03/10/2025", rows(0)(report.Columns.IndexOf("Dt of Svc")))
+    End Sub
+
+    ' Aging by encounter: the same narrowing gives the two encounters with their line items summed in their categories.
+    <Fact>
+    Public Sub AgingByEncounterAsOfADateAndAPickedProvider()
+        AgedCharges()
+        Dim report = RunReport(AddressOf modReportListings.MMRptATBFinAgingCategoriesByEncounter,
+                               Sub(filter)
+                                   AsOf(filter, "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Gamma))
+        Assert.Empty(report.Messages)
+        Dim rows = report.Rows.Where(Function(r) r(report.Columns.IndexOf("E/I")) <> "").ToList()
+        Assert.Equal({"951101", "951103"}, rows.Select(Function(r) r(report.Columns.IndexOf("E/I"))))
+        Assert.Equal({"$40.00", "$80.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("Ln Itm Amt"))))
+        Assert.Equal({"", "$80.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("61-90"))))
     End Sub
 
 End Class
