@@ -18,9 +18,6 @@ Module modFinancialSetupsNamedStandIn
 
 
 
-    Public Sub NGSetupMonthlySIMAmountTransactions(ByVal bAmount As Boolean)
-        NotAvailable("monthly SIM transactions")
-    End Sub
 
 
     Public Sub NGSetupMonthlyChangeInAR(ByVal bPrimaryPayer As Boolean, ByVal bEncRate As Boolean)
@@ -32,8 +29,5 @@ Module modFinancialSetupsNamedStandIn
         NotAvailable("provider productivity RVU")
     End Sub
 
-    Public Sub NGSetupMonthlySIMTransactionsSource()
-        NotAvailable("monthly SIM transactions by source")
-    End Sub
 
 End Module

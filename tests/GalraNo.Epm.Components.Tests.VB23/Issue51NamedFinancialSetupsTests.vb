@@ -234,4 +234,66 @@ Public Class Issue51NamedFinancialSetupsTests
         Assert.Equal({"", "$80.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("61-90"))))
     End Sub
 
+    ''' <summary>Service items billed: Dr Gamma's office visits of 03/10 (100.00, 60.00 paid by ERA on 03/20) and 03/15 (60.00,
+    ''' 20.00 paid by hand on 04/05), Dr Delta's of 03/12 and Dr Gamma's of 04/10.</summary>
+    Private Sub ServiceItems()
+        Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, delete_ind) VALUES (@p0, 'Insurance Payment 9511', 'C', 'N')", New Guid(InsPayment))
+        Charge(1, Gamma, "2025-03-10", 100D)
+        Charge(2, Delta, "2025-03-12", 50D)
+        Charge(3, Gamma, "2025-03-15", 60D)
+        Charge(4, Gamma, "2025-04-10", 70D)
+        Payment(1, Acme, "2025-03-20", -60D)
+        Payment(3, Acme, "2025-04-05", -20D)
+        Exec("UPDATE transactions SET source = CASE WHEN tran_amt = -60 THEN 'ERA' ELSE 'Manual' END WHERE practice_id = @p0", Practice)
+    End Sub
+
+    ' Service item summary with extended amount and transactions: March 2025 and Dr Gamma picked sum his two March office
+    ' visits with the payments on them.
+    <Fact>
+    Public Sub ServiceItemSummaryNarrowedByServiceDatesAndAPickedProvider()
+        ServiceItems()
+        Dim report = RunReport(Sub() modReportListings.MMRptMonthlySIMAmountTransactions("Service Item Summary with Extended Amt and Transactions"),
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Gamma))
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Sv It")) = "OV1")
+        Assert.Equal("2", row(report.Columns.IndexOf("Enc Count")))
+        Assert.Equal("$160.00", row(report.Columns.IndexOf("Ext Amt")))
+        Assert.Equal("-$80.00", row(report.Columns.IndexOf("Pay Amt")))
+    End Sub
+
+    ' Qualified encounter: of the same charges only the qualified encounter's (951101) is counted.
+    <Fact>
+    Public Sub QualifiedEncounterNarrowedByServiceDatesAndAPickedProvider()
+        ServiceItems()
+        Exec("UPDATE patient_encounter SET fqhc_enc_ind = CASE WHEN enc_nbr = 951101 THEN 'Y' ELSE 'N' END WHERE practice_id = @p0", Practice)
+        Dim report = RunReport(Sub() modReportListings.MMRptMonthlySIMAmountTransactions("Qualified Encounter"),
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Gamma))
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Sv It")) = "OV1")
+        Assert.Equal("1", row(report.Columns.IndexOf("Enc Count")))
+        Assert.Equal("$100.00", row(report.Columns.IndexOf("Ext Amt")))
+    End Sub
+
+    ' Service item summary with transactions source: posted in March 2025 and Dr Gamma picked leave the ERA payment.
+    <Fact>
+    Public Sub ServiceItemTransactionsSourceNarrowedByPostDatesAndAPickedProvider()
+        ServiceItems()
+        Dim report = RunReport(AddressOf modReportListings.MMRptMonthlySIMTransactionsSource,
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Gamma))
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Sv It")) = "OV1")
+        Assert.Equal("ERA", row(report.Columns.IndexOf("Source")))
+        Assert.Equal("1", row(report.Columns.IndexOf("Tran Count")))
+        Assert.Equal("-$60.00", row(report.Columns.IndexOf("Pay Amt")))
+    End Sub
+
 End Class
