@@ -20,9 +20,6 @@ Module modFinancialSetupsNamedStandIn
 
 
 
-    Public Sub NGSetupMonthlyChangeInAR(ByVal bPrimaryPayer As Boolean, ByVal bEncRate As Boolean)
-        NotAvailable("monthly change in A/R")
-    End Sub
 
 
     Public Sub NGSetupProviderProdRVU()

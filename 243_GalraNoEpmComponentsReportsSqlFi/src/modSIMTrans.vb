@@ -72,8 +72,8 @@ Module modSIMTrans
             .FilterColumn = "sum(amt)"
             .ColumnAlias = mmRptColAliasChargeAmt
         End With
-        SetupSIMAmountColumn(8, mmPaymentText, "sum(paid_amt)", 25105)
-        SetupSIMAmountColumn(9, mmAdjustmentText, "sum(adj_amt)", 25106)
+        SetupSIMAmountColumn(8, mmPaymentText, "sum(paid_amt)", mmRptColAliasPayAmt)
+        SetupSIMAmountColumn(9, mmAdjustmentText, "sum(adj_amt)", mmRptColAliasAdjAmt)
 
     End Sub
 
@@ -125,8 +125,8 @@ Module modSIMTrans
             .FilterColumn = "count(distinct trans_id)"
             .ColumnAlias = 25107
         End With
-        SetupSIMAmountColumn(7, mmPaymentText, "sum(paid_amt)", 25105)
-        SetupSIMAmountColumn(8, mmAdjustmentText, "sum(adj_amt)", 25106)
+        SetupSIMAmountColumn(7, mmPaymentText, "sum(paid_amt)", mmRptColAliasPayAmt)
+        SetupSIMAmountColumn(8, mmAdjustmentText, "sum(adj_amt)", mmRptColAliasAdjAmt)
 
     End Sub
 

@@ -296,4 +296,38 @@ Public Class Issue51NamedFinancialSetupsTests
         Assert.Equal("-$60.00", row(report.Columns.IndexOf("Pay Amt")))
     End Sub
 
+    ' Monthly changes in A/R: processed in March 2025 and Dr Gamma picked, his two March charges and the payment processed
+    ' in March make March's change (the April payment and charge and Dr Delta's charge stay out).
+    <Fact>
+    Public Sub MonthlyChangesInARNarrowedByProcessDatesAndAPickedProvider()
+        ServiceItems()
+        Dim report = RunReport(Sub() modReportListings.MMRptARPeriodSummary(False, False),
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Gamma))
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Month")) <> "")
+        Assert.Equal("202503", row(report.Columns.IndexOf("Month")))
+        Assert.Equal("$160.00", row(report.Columns.IndexOf("Chg Amt")))
+        Assert.Equal("-$60.00", row(report.Columns.IndexOf("Pay Amt")))
+        Assert.Equal("$100.00", row(report.Columns.IndexOf("A/R Change")))
+    End Sub
+
+    ' Monthly changes in A/R by primary payer: the same month split by the encounters' primary payers.
+    <Fact>
+    Public Sub MonthlyChangesInARByPrimaryPayerSplitsTheMonthByPayer()
+        ServiceItems()
+        Exec("UPDATE patient_encounter SET cob1_payer_id = CASE WHEN enc_nbr = 951103 THEN @p1 ELSE @p0 END WHERE practice_id = @p2", New Guid(Acme), New Guid(Best), Practice)
+        Dim report = RunReport(Sub() modReportListings.MMRptARPeriodSummary(True, False),
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Gamma))
+        Assert.Empty(report.Messages)
+        Dim rows = report.Rows.Where(Function(r) r(report.Columns.IndexOf("Month")) <> "").ToList()
+        Assert.Equal({"Acme Health", "Best Care"}, rows.Select(Function(r) r(report.Columns.IndexOf("Prim Payer"))))
+        Assert.Equal({"$40.00", "$60.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("A/R Change"))))
+    End Sub
+
 End Class
