@@ -22,9 +22,6 @@ Module modFinancialSetupsNamedStandIn
 
 
 
-    Public Sub NGSetupProviderProdRVU()
-        NotAvailable("provider productivity RVU")
-    End Sub
 
 
 End Module

@@ -15,6 +15,7 @@ Public Class Issue51NamedFinancialSetupsTests
     Private Const Acme As String = "d1111111-0000-0000-0000-000000009511"
     Private Const Best As String = "d2222222-0000-0000-0000-000000009511"
     Private Const InsPayment As String = "a9999999-0000-0000-0000-000000009511"
+    Private Const Library As String = "b9999999-0000-0000-0000-000000009511"
 
     Public Sub New()
         Clean()
@@ -34,6 +35,8 @@ Public Class Issue51NamedFinancialSetupsTests
         Exec("DELETE FROM location_mstr WHERE location_id = @p0", North)
         Exec("DELETE FROM payer_mstr WHERE payer_id IN (@p0, @p1)", Acme, Best)
         Exec("DELETE FROM tran_code_mstr WHERE tran_code_id = @p0", New Guid(InsPayment))
+        Exec("DELETE FROM service_item_mstr WHERE service_item_lib_id = @p0", New Guid(Library))
+        Exec("DELETE FROM library_mstr WHERE library_id = @p0", New Guid(Library))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -328,6 +331,31 @@ Public Class Issue51NamedFinancialSetupsTests
         Dim rows = report.Rows.Where(Function(r) r(report.Columns.IndexOf("Month")) <> "").ToList()
         Assert.Equal({"Acme Health", "Best Care"}, rows.Select(Function(r) r(report.Columns.IndexOf("Prim Payer"))))
         Assert.Equal({"$40.00", "$60.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("A/R Change"))))
+    End Sub
+
+    ' Provider productivity by RVU: March 2025 and Dr Gamma picked list his two March office visits with the RVU the
+    ' practice's library names "Work RVU" (1.5 a visit) and its total for their quantity.
+    <Fact>
+    Public Sub ProviderProductivityByRVUNarrowedByServiceDatesAndAPickedProvider()
+        Exec("INSERT INTO library_mstr (library_id, description, rvu1) VALUES (@p0, 'Library 9511', 'Work RVU')", New Guid(Library))
+        Exec("INSERT INTO service_item_mstr (service_item_lib_id, service_item_id, description, rvu1) VALUES (@p0, 'OV1', 'Office visit', 1.5)", New Guid(Library))
+        Exec("UPDATE practice_misc SET service_item_lib_id = @p0 WHERE practice_id = @p1", New Guid(Library), Practice)
+        ServiceItems()
+        Exec("UPDATE charges SET service_item_lib_id = @p0, quantity = CASE WHEN amt = 60 THEN 2 ELSE 1 END WHERE practice_id = @p1", New Guid(Library), Practice)
+        Dim report = RunReport(AddressOf modReportListings.MMRptProviderProdRVU,
+                               Sub(filter)
+                                   Dim columns As Object = UiDriver.Find(Of Control)(filter, "lstColumns")
+                                   For i As Integer = 0 To CInt(columns.ListCount) - 1
+                                       columns.Checked(i) = True
+                                   Next
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Gamma))
+        Assert.Empty(report.Messages)
+        Dim rows = report.Rows.Where(Function(r) r(report.Columns.IndexOf("E/I")) <> "").ToList()
+        Assert.Equal({"951101", "951103"}, rows.Select(Function(r) r(report.Columns.IndexOf("E/I"))))
+        Assert.All(rows, Sub(r) Assert.Equal("Dr Gamma", r(report.Columns.IndexOf("Rendering"))))
+        Assert.Equal({"1.5", "3"}, rows.Select(Function(r) r(report.Columns.IndexOf("Work RVU Total"))))
     End Sub
 
 End Class
