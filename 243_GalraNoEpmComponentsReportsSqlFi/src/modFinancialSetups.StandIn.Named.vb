@@ -12,9 +12,6 @@ Module modFinancialSetupsNamedStandIn
     End Sub
 
 
-    Public Sub NGSetupContractualAnalysis()
-        NotAvailable("contractual analysis")
-    End Sub
 
 
 

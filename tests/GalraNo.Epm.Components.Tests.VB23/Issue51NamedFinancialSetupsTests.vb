@@ -358,4 +358,34 @@ Public Class Issue51NamedFinancialSetupsTests
         Assert.Equal({"1.5", "3"}, rows.Select(Function(r) r(report.Columns.IndexOf("Work RVU Total"))))
     End Sub
 
+    ' Contractual analysis: March 2025 and Acme picked on the payer tab leave encounter 951101's charge (100.00), which
+    ' Acme allowed at 80.00, paid 60.00 of and adjusted 20.00: 80.00 expected, 20.00 short of it.
+    <Fact>
+    Public Sub ContractualAnalysisNarrowedByServiceDatesAndAPickedPayer()
+        Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, delete_ind) VALUES (@p0, 'Insurance Payment 9511', 'C', 'N')", New Guid(InsPayment))
+        For Each e In {New Object() {1, Acme, "2025-03-10"}, New Object() {2, Best, "2025-03-12"}, New Object() {3, Acme, "2025-04-02"}}
+            Charge(CInt(e(0)), Gamma, CStr(e(2)), 100D)
+            Exec("UPDATE patient_encounter SET cob1_payer_id = @p0 WHERE enc_nbr = @p1", New Guid(CStr(e(1))), 951100 + CInt(e(0)))
+            Payment(CInt(e(0)), CStr(e(1)), CStr(e(2)), -60D)
+        Next
+        Exec("UPDATE trans_detail SET allowed_amt = 80 WHERE practice_id = @p0", Practice)
+        Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, payer_id, type, tran_amt, post_ind, post_date, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, 'A', -20, 'Y', '2025-03-21', '2025-03-21')",
+             New Guid("8" & New String("1"c, 7) & "-0000-0000-0000-000000009511"), Practice, New Guid("e1111111-0000-0000-0000-000000009511"), New Guid(Acme))
+        Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, adj_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', -20, 'Y')",
+             New Guid("8" & New String("1"c, 7) & "-0000-0000-0000-000000009511"), New Guid("f1111111-0000-0000-0000-000000009511"), Practice, New Guid("e1111111-0000-0000-0000-000000009511"))
+        Dim report = RunReport(AddressOf modReportListings.MMRptContractualAnalysis,
+                               Sub(filter)
+                                   DateRange(filter, 0, "03/01/2025", "03/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub, dialog:=Pick(Acme))
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Encounter")) <> "")
+        Assert.Equal("951101", row(report.Columns.IndexOf("Encounter")))
+        Assert.Equal("Acme Health", row(report.Columns.IndexOf("Payer Name")))
+        Assert.Equal("$80.00", row(report.Columns.IndexOf("Allowed Amt")))
+        Assert.Equal("-$60.00", row(report.Columns.IndexOf("Act TP Pay Amt")))
+        Assert.Equal("$80.00", row(report.Columns.IndexOf("Expected Reimb")))
+        Assert.Equal("$20.00", row(report.Columns.IndexOf("Diff Pay Amt")))
+    End Sub
+
 End Class
