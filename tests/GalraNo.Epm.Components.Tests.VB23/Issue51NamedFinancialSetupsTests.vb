@@ -37,6 +37,7 @@ Public Class Issue51NamedFinancialSetupsTests
         Exec("DELETE FROM tran_code_mstr WHERE tran_code_id = @p0", New Guid(InsPayment))
         Exec("DELETE FROM service_item_mstr WHERE service_item_lib_id = @p0", New Guid(Library))
         Exec("DELETE FROM library_mstr WHERE library_id = @p0", New Guid(Library))
+        Exec("DELETE FROM ac_audit_log WHERE practice_id = @p0", Practice)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -91,6 +92,24 @@ Public Class Issue51NamedFinancialSetupsTests
             If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
         Next
         f.txtSingleDate(0S).CtlText = [date]
+    End Sub
+
+    ''' <summary>Sets a column's own filter on the custom filter tab: its operator by name and its value.</summary>
+    Private Shared Sub ColumnFilter(ByVal filter As Form, ByVal column As String, ByVal op As String, ByVal value As String)
+        Dim f As Object = filter
+        For i As Integer = 0 To CInt(f.lblCustomField.Count) - 1
+            If CStr(f.lblCustomField(i).Text) = column Then
+                Dim combo As Object = f.cboCustomFilterExp(i)
+                For j As Integer = 0 To CInt(combo.ListCount) - 1
+                    If CStr(combo.List(j).Text) = op Then combo.ListIndex = j
+                Next
+                Dim custom = CType(filter.GetType().GetField("masCustomFilter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(filter), String(,))
+                Dim box As Object = filter.GetType().GetMethod("MMGetTextBoxControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(filter, New Object() {custom(2, i), CShort(custom(1, i)), "FROM"})
+                box.Text = value
+                Return
+            End If
+        Next
+        Throw New InvalidOperationException("No custom filter for " & column)
     End Sub
 
     ''' <summary>Picks the item of that id in the report search that a filter tab's button opens.</summary>
@@ -386,6 +405,28 @@ Public Class Issue51NamedFinancialSetupsTests
         Assert.Equal("-$60.00", row(report.Columns.IndexOf("Act TP Pay Amt")))
         Assert.Equal("$80.00", row(report.Columns.IndexOf("Expected Reimb")))
         Assert.Equal("$20.00", row(report.Columns.IndexOf("Diff Pay Amt")))
+    End Sub
+
+    ' Anesthesia concurrency audit log (its listing hands the designer no filter fields): the two charges the audit
+    ' logged, narrowed by a column's own filter to encounter 951103's, held with its status.
+    <Fact>
+    Public Sub AnesthesiaConcurrencyAuditLogNarrowedByAColumnsOwnFilter()
+        Charge(1, Gamma, "2025-03-10", 100D)
+        Charge(3, Gamma, "2025-03-15", 60D)
+        Exec("INSERT INTO ac_audit_log (practice_id, charge_id, audit_pass_ind, audit_hold_ind, audit_status, old_amt, unit_price, contract_allwd_amt, create_timestamp, created_by) VALUES " &
+             "(@p0, 'f1111111-0000-0000-0000-000000009511', 'Y', 'N', 'Passed', 100, 100, 90, '2025-03-11', @p1), " &
+             "(@p0, 'f3333333-0000-0000-0000-000000009511', 'N', 'Y', 'Concurrent with encounter 951101', 75, 60, 50, '2025-03-16', @p1)", Practice, CInt(Practice))
+        Dim report = RunReport(AddressOf modReportListings.MMRptAnesthesiaConcurrencyAuditLog,
+                               Sub(filter) ColumnFilter(filter, "Encounter", "Equals", "951103"))
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Encounter")) <> "")
+        Assert.Equal("951103", row(report.Columns.IndexOf("Encounter")))
+        Assert.Equal("Collect, Cora", row(report.Columns.IndexOf("Pat Name")))
+        Assert.Equal("03/16/2025", row(report.Columns.IndexOf("Audit Dt")))
+        Assert.Equal("$75.00", row(report.Columns.IndexOf("Old Amt")))
+        Assert.Equal("$60.00", row(report.Columns.IndexOf("Chg Amt")))
+        Assert.Equal("Y", row(report.Columns.IndexOf("Held")))
+        Assert.Equal("Concurrent with encounter 951101", row(report.Columns.IndexOf("Audit Status")))
     End Sub
 
 End Class
