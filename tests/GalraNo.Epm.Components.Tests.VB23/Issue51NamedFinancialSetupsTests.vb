@@ -54,6 +54,20 @@ Public Class Issue51NamedFinancialSetupsTests
              New Guid("f" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, encounter, New Guid(Cora), New Guid(North), New Guid(provider), amount, CDate(serviceDate), CInt(Practice))
     End Sub
 
+    ' My Daily Charges: the charges the signed-on user entered today (the report's default date range), not another
+    ' user's of today nor the user's of another day.
+    <Fact>
+    Public Sub MyDailyChargesListsTheUsersChargesEnteredToday()
+        Charge(1, Gamma, "2025-03-10", 100D)
+        Charge(2, Gamma, "2025-03-12", 80D)
+        Charge(3, Gamma, "2025-03-15", 60D)
+        Exec("UPDATE charges SET create_timestamp = CASE WHEN amt = 60 THEN now() - interval '2 days' ELSE now() END, created_by = CASE WHEN amt = 80 THEN 1 ELSE created_by END WHERE practice_id = @p0", Practice)
+        Dim report = RunReport(Sub() modReportListings.MMRptCharges("MyDailyCharges"), Sub(filter)
+                                                                                        End Sub)
+        Assert.Empty(report.Messages)
+        Assert.Equal({"951101"}, report.Column("E/I").Where(Function(v) v <> "").ToList())
+    End Sub
+
     ''' <summary>Encounters billed to a primary payer, each with a charge whose insurance owes the amount given.</summary>
     Private Sub InsuranceOwes()
         For Each e In {New Object() {4, Acme, "2025-03-10", 70D}, New Object() {5, Acme, "2025-03-20", 30D},
