@@ -171,7 +171,7 @@ Module modARChange
             .ColumnName = "Month"
             .ColumnWidth = 50
             .FilterColumn = "substring(closing_date, 1, 6)"
-            .ColumnAlias = 25108 ' new: only needs to be unique
+            .ColumnAlias = 25408 ' new: only needs to be unique
         End With
         With gacColumns(iCol + 1)
             .ColumnName = mmChargeAmtText
@@ -203,7 +203,7 @@ Module modARChange
             .ColumnAlign = 2
             .FilterType = 5
             .FilterColumn = "sum(isnull(chg_amt,0) + isnull(paid_amt,0) + isnull(adj_amt,0))"
-            .ColumnAlias = 25109 ' new: only needs to be unique
+            .ColumnAlias = 25409 ' new: only needs to be unique
         End With
 
     End Sub

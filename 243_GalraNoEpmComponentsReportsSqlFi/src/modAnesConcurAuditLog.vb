@@ -93,27 +93,27 @@ Module modAnesConcurAuditLog
             .FilterColumn = "c.cpt4_code_id"
             .ColumnAlias = mmRptColAliasCpt4Id
         End With
-        SetupAuditAmountColumn(9, "Old Amt", "al.old_amt", 25110) ' new: only needs to be unique
+        SetupAuditAmountColumn(9, "Old Amt", "al.old_amt", 25410) ' new: only needs to be unique
         SetupAuditAmountColumn(10, mmChargeAmtText, "c.amt", mmRptColAliasChargeAmt)
-        SetupAuditAmountColumn(11, "Unit Price", "al.unit_price", 25111) ' new: only needs to be unique
+        SetupAuditAmountColumn(11, "Unit Price", "al.unit_price", 25411) ' new: only needs to be unique
         SetupAuditAmountColumn(12, "Contract Allowed Amt", "al.contract_allwd_amt", MITAREXRptColumnAliases.rptcolalsanesConAmt)
         With gacColumns(13)
             .ColumnName = "Passed"
             .ColumnWidth = 40
             .FilterColumn = "al.audit_pass_ind"
-            .ColumnAlias = 25112 ' new: only needs to be unique
+            .ColumnAlias = 25412 ' new: only needs to be unique
         End With
         With gacColumns(14)
             .ColumnName = "Held"
             .ColumnWidth = 40
             .FilterColumn = "al.audit_hold_ind"
-            .ColumnAlias = 25113 ' new: only needs to be unique
+            .ColumnAlias = 25413 ' new: only needs to be unique
         End With
         With gacColumns(15)
             .ColumnName = "Audit Status"
             .ColumnWidth = 200
             .FilterColumn = "al.audit_status"
-            .ColumnAlias = 25114 ' new: only needs to be unique
+            .ColumnAlias = 25414 ' new: only needs to be unique
         End With
 
     End Sub

@@ -199,7 +199,7 @@ Module modContractAnalysis
             .DrillColumn = True
             .ColumnType = 6
             .FilterColumn = "enc_id"
-            .ColumnAlias = 25104
+            .ColumnAlias = 25404
         End With
 
     End Sub

@@ -177,7 +177,7 @@ Module modInsCollections
                 .FilterColumn = "billable_date"
                 .FormatCol = FormattingTypes.DAY_FORMAT
                 .FilterType = CriteriaFilterType.LEFT_DATE_LINK
-                .ColumnAlias = 25101 ' new: only needs to be unique
+                .ColumnAlias = 25401 ' new: only needs to be unique
             End With
             lIndex = 8
         Else
@@ -187,7 +187,7 @@ Module modInsCollections
                 .ColumnAlign = 2
                 .ColumnType = 3
                 .FilterColumn = "count(distinct enc_id)"
-                .ColumnAlias = 25102 ' new: only needs to be unique
+                .ColumnAlias = 25402 ' new: only needs to be unique
             End With
             lIndex = 5
         End If
@@ -197,7 +197,7 @@ Module modInsCollections
             .ColumnAlign = 2
             .FilterType = 5
             .FilterColumn = "sum(ins_amt)"
-            .ColumnAlias = 25103 ' new: only needs to be unique
+            .ColumnAlias = 25403 ' new: only needs to be unique
         End With
         With gacColumns(lIndex + 1)
             .ColumnName = "Pat Bal"
@@ -214,7 +214,7 @@ Module modInsCollections
                 .DrillColumn = True
                 .ColumnType = 6
                 .FilterColumn = "enc_id"
-                .ColumnAlias = 25104 ' new: only needs to be unique
+                .ColumnAlias = 25404 ' new: only needs to be unique
             End With
         End If
 

@@ -54,7 +54,7 @@ Module modSIMTrans
             .ColumnAlign = 2
             .ColumnType = 3
             .FilterColumn = "count(distinct enc_id)"
-            .ColumnAlias = 25102
+            .ColumnAlias = 25402
         End With
         With gacColumns(6)
             .ColumnName = "Qty"
@@ -123,7 +123,7 @@ Module modSIMTrans
             .ColumnAlign = 2
             .ColumnType = 3
             .FilterColumn = "count(distinct trans_id)"
-            .ColumnAlias = 25107
+            .ColumnAlias = 25407
         End With
         SetupSIMAmountColumn(7, mmPaymentText, "sum(paid_amt)", mmRptColAliasPayAmt)
         SetupSIMAmountColumn(8, mmAdjustmentText, "sum(adj_amt)", mmRptColAliasAdjAmt)

@@ -127,6 +127,18 @@ Public Class Issue51FinancialSetupsTests
         Assert.Contains("20.00", row(report.Columns.IndexOf("Ref Amt")))
     End Sub
 
+    ' Adjustments: the same filters leave adjustment 4's line item, with its amount.
+    <Fact>
+    Public Sub AdjustmentsNarrowedByPostDatesAndAPickedRenderingProvider()
+        Dim report = RunReport(AddressOf modReportListings.MMRptAdjustments, AddressOf MarchAndGamma, dialog:=Take(Gamma))
+        Assert.Empty(report.Messages)
+        Assert.Contains("Adjustments", report.Header)
+        Assert.Equal({"Tran 4"}, report.Column("Track Desc").Where(Function(v) v <> "").ToArray())
+        Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("Track Desc")) = "Tran 4")
+        Assert.Equal("Collect, Cora", row(report.Columns.IndexOf("Name")))
+        Assert.Contains("15.00", row(report.Columns.IndexOf("Adj Amt")))
+    End Sub
+
     ' Encounters listing: encounters of March 2025 with Dr Gamma picked on the Rendering tab leave encounter 955101 (Dr
     ' Delta's encounter 955102 and Dr Gamma's April encounter 955103 stay out), in its columns.
     <Fact>
