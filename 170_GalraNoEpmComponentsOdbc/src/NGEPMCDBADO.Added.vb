@@ -1,7 +1,7 @@
 ' Members of NGEPMCDBADO that its other files call and none declares, written from those callers:
 ' DBLoadArray (the INGEPMCDB select into a (column, row) string array, on the same SQL building and
 ' statement path as DBLoadArrayDS, with the column formats that take several selected columns joined and
-' each column's format applied),
+' each column's format applied, and a binary column handed on as the file that DBGetData writes),
 ' CheckCache (the master-cache loader that GetPref and LoadFromCache use), PracticePrefCache (the
 ' practice cache of a preference key) and RETURN_GOOD (DBTransText's success code, -1 like DBStartTrans).
 Imports GalraNo.Epm.Components.App
@@ -109,7 +109,13 @@ Partial Public Class NGEPMCDBADO
                 Do While DbDataReaderRead()
                     Dim asSelected(iSelected) As String
                     For iCol As Short = 1 To iSelected
-                        asSelected(iCol) = GetString(mDbReader, iCol, iLen)
+                        If iCol <= iVarCols AndAlso cTrans.VarFormat(iCol) = TransTypeFormat.mmFormatBinaryDirect AndAlso Not mDbReader.IsDBNull(iCol - 1) Then
+                            ' A binary column (an image's data) is handed on as DBGetData reads it: the temp file that
+                            ' holds its bytes, or the bytes in abBinOut where the caller gives one.
+                            DBGetData(lHstmt, asSelected(iCol), iCol, TransTypeFormat.mmFormatBinFilePath, abBinOut)
+                        Else
+                            asSelected(iCol) = GetString(mDbReader, iCol, iLen)
+                        End If
                     Next iCol
                     lRows.Add(JoinColumns(cTrans, iVarCols, asSelected, iNumCols))
                     If cTrans.MaxRecords > 0 AndAlso lRows.Count >= cTrans.MaxRecords Then Exit Do
