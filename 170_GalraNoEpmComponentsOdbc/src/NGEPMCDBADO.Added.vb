@@ -265,7 +265,7 @@ Partial Public Class NGEPMCDBADO
     ''' Makes sure the cache named holds current rows: on its first use, and again once its refresh
     ''' interval (GetTimerInc, seconds) has passed, it is read from its table with the where clause that
     ''' InitWhere set. A single-row (preference) cache also gets each column's display form (its format, an
-    ''' indicator column True or False). Returns -1
+    ''' indicator column True or False, a whole-number column a number). Returns -1
     ''' when the cache is ready, else the failing DBLoadArray result (0 with no table).
     ''' </summary>
     Private Function CheckCache(ByVal eCacheName As CacheNameEnum) As Short
@@ -310,6 +310,11 @@ Partial Public Class NGEPMCDBADO
                 If iFormat = 0 AndAlso iCol <= asColumns.Length AndAlso LCase(Trim(asColumns(iCol - 1))).EndsWith("_ind") Then iFormat = TransTypeFormat.mmFormatYesNo
                 If iFormat = TransTypeFormat.mmFormatYesNo Then
                     avProcessed(iCol) = (UCase(Trim(sValue)) = "Y")
+                ElseIf iFormat = TransTypeFormat.mmFormatInt Then
+                    ' A whole-number column (InitApp's format 9: the lookup limits, the appointment increment) is a number
+                    ' for the screens, which convert or compare it as one; one that the user or practice has not saved
+                    ' (no row, or no value) is 0, which the lookups take as no limit and the screens as their own default.
+                    avProcessed(iCol) = CInt(Val(sValue))
                 ElseIf iFormat <> 0 Then
                     avProcessed(iCol) = DBFormat(sValue, iFormat, True)
                 Else

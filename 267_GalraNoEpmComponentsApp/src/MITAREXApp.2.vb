@@ -323,6 +323,8 @@ Partial Public Class MITAREXApp
         sCols = sCols & "as_req_ihs_el_sts_uds_ind, as_req_trib_class_uds_ind, as_req_decendancy_uds_ind, as_req_fam_info_uds_ind, as_require_pdp_ind"
 
         matCache(2).sColumns = sCols
+        ' The appointment increment (as_def_increment, key 1107) is a whole number, as the user's lookup limits below.
+        matCache(2).aiFormat(7) = 9
 
         ' Entry 23 reads the practice_as columns that entry 2 does not select. A new practice_as
         ' column can go in either list, but not in both.
