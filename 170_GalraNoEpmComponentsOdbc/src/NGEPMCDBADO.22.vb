@@ -152,6 +152,9 @@ Err:
          gsCountryKey = mcMisc.CountryKey
       End If
 
+      ' The person lookup's last-four SSN display, named by its column's place (12054), is the practice misc key 1954.
+      If ePref = PreferenceKeyID.mmDispL4SSNOnPLIndByPlace Then ePref = PreferenceKeyID.mmDispL4SSNOnPLInd
+
       ' 267's catalogue (InitApp) keeps each practice preference cache in its own block of a hundred keys.
       Dim eCache As CacheNameEnum = PracticePrefCache(ePref)
       If eCache <> CacheNameEnum.ngCacheNameUndefined Then

@@ -1586,6 +1586,8 @@ Public Enum PreferenceKeyID As Integer
     PERSON_LOOKUP_PHONETIC_SEARCH_COLUMN_USER_PREF = mmUserPhoneticSearchInd
     Person_PrefixSuffix = mmAllowSuffixPrefixInd
     Person_SSNMask4 = mmDispL4SSNOnPLInd
+    ' 094's person lookup names the same setting by its column's place, 54 in the practice misc cache, as "1,2,0,54".
+    mmDispL4SSNOnPLIndByPlace = 12054
     PersonLookupMaxRecsRetrievedPref = mmPeopLookupLimit
     PLDefaultFocusCombo = mmPatLookupCrsrStart
     PLGetDefaultAreaCode = mmDefAreaCode
