@@ -1,7 +1,7 @@
 ' Members of NGEPMCDBADO that its other files call and none declares, written from those callers:
 ' DBLoadArray (the INGEPMCDB select into a (column, row) string array, on the same SQL building and
 ' statement path as DBLoadArrayDS, with the column formats that take several selected columns joined and
-' each column's format applied),
+' each column's format applied, and a binary column handed on as the file that DBGetData writes),
 ' CheckCache (the master-cache loader that GetPref and LoadFromCache use), PracticePrefCache (the
 ' practice cache of a preference key) and RETURN_GOOD (DBTransText's success code, -1 like DBStartTrans).
 Imports GalraNo.Epm.Components.App
@@ -109,7 +109,13 @@ Partial Public Class NGEPMCDBADO
                 Do While DbDataReaderRead()
                     Dim asSelected(iSelected) As String
                     For iCol As Short = 1 To iSelected
-                        asSelected(iCol) = GetString(mDbReader, iCol, iLen)
+                        If iCol <= iVarCols AndAlso cTrans.VarFormat(iCol) = TransTypeFormat.mmFormatBinaryDirect AndAlso Not mDbReader.IsDBNull(iCol - 1) Then
+                            ' A binary column (an image's data) is handed on as DBGetData reads it: the temp file that
+                            ' holds its bytes, or the bytes in abBinOut where the caller gives one.
+                            DBGetData(lHstmt, asSelected(iCol), iCol, TransTypeFormat.mmFormatBinFilePath, abBinOut)
+                        Else
+                            asSelected(iCol) = GetString(mDbReader, iCol, iLen)
+                        End If
                     Next iCol
                     lRows.Add(JoinColumns(cTrans, iVarCols, asSelected, iNumCols))
                     If cTrans.MaxRecords > 0 AndAlso lRows.Count >= cTrans.MaxRecords Then Exit Do
@@ -259,7 +265,7 @@ Partial Public Class NGEPMCDBADO
     ''' Makes sure the cache named holds current rows: on its first use, and again once its refresh
     ''' interval (GetTimerInc, seconds) has passed, it is read from its table with the where clause that
     ''' InitWhere set. A single-row (preference) cache also gets each column's display form (its format, an
-    ''' indicator column True or False). Returns -1
+    ''' indicator column True or False, a whole-number column a number). Returns -1
     ''' when the cache is ready, else the failing DBLoadArray result (0 with no table).
     ''' </summary>
     Private Function CheckCache(ByVal eCacheName As CacheNameEnum) As Short
@@ -304,6 +310,11 @@ Partial Public Class NGEPMCDBADO
                 If iFormat = 0 AndAlso iCol <= asColumns.Length AndAlso LCase(Trim(asColumns(iCol - 1))).EndsWith("_ind") Then iFormat = TransTypeFormat.mmFormatYesNo
                 If iFormat = TransTypeFormat.mmFormatYesNo Then
                     avProcessed(iCol) = (UCase(Trim(sValue)) = "Y")
+                ElseIf iFormat = TransTypeFormat.mmFormatInt Then
+                    ' A whole-number column (InitApp's format 9: the lookup limits, the appointment increment) is a number
+                    ' for the screens, which convert or compare it as one; one that the user or practice has not saved
+                    ' (no row, or no value) is 0, which the lookups take as no limit and the screens as their own default.
+                    avProcessed(iCol) = CInt(Val(sValue))
                 ElseIf iFormat <> 0 Then
                     avProcessed(iCol) = DBFormat(sValue, iFormat, True)
                 Else
