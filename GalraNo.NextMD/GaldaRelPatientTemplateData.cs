@@ -11,7 +11,7 @@ namespace GalraNo.GaldaRel.Practice
     /// stored text, which the message handlers pass on; the screens read the answers by table and field
     /// through DataTables).
     /// </summary>
-    public partial class GaldaRelPatientTemplateData : NGWebObject
+    public partial class GaldaRelPatientTemplateData : GalraNo.GaldaRel.Core.NGWebRowObject
     {
         [NonSerialized]
         private TemplateDataTables m_DataTables;
@@ -21,7 +21,7 @@ namespace GalraNo.GaldaRel.Practice
             : base(reader)
         { }
 
-        /// <summary>When the answers were imported into the chart, or rejected (not stored).</summary>
+        /// <summary>When the answers were imported into the chart, or rejected.</summary>
         [XmlIgnore]
         public DateTime? ImportDate { get; set; }
 

@@ -8,5 +8,11 @@ namespace GalraNo.GaldaRel.Practice
         {
             get { return Find(d => d.MemberId == memberId); }
         }
+
+        /// <summary>True where the patient gave answers to the member of that id.</summary>
+        public new bool ContainsId(string memberId)
+        {
+            return this[memberId] != null;
+        }
     }
 }

@@ -10,8 +10,8 @@ using GalraNo.NextMD.Data;
 namespace GalraNo.GaldaRel.Templates
 {
     /// <summary>
-    /// A template set assigned to a patient again and again (table template_assignment): every
-    /// recurrence_days days from next_recurrence_date the set is sent to the patient once more.
+    /// A template set assigned to a patient (table template_assignment): where it stands, and, for a set
+    /// assigned again and again, every recurrence_days days from next_recurrence_date the set is sent once more.
     /// </summary>
     [Serializable]
     public partial class GaldaRelTemplateAssignment : NGWebRowObject
@@ -52,13 +52,55 @@ namespace GalraNo.GaldaRel.Templates
 
         public DateTime? DateAssigned { get; set; }
 
-        /// <summary>
-        /// Not stored: the files give no table or columns for a patient's assigned template sets (state,
-        /// dates, EMR person), only template_assignment's recurrences. Save answers false with this reason.
-        /// </summary>
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM template_assignment WHERE row_id = @Id";
+        }
+
         protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            throw new NotSupportedException("A template assignment is not stored: no source gives the table of patients' assigned template sets.");
+            return "INSERT INTO template_assignment (row_id, name, template_set_id, template_set_name, person_id, emr_person_id, patient_first_name, patient_last_name, " +
+                "nx_practice_id, emr_practice_id, proxy_id, encounter_id, current_state, date_assigned, date_completed, date_imported, date_revoked, " +
+                "date_of_next_recurrence, recurrence_days, next_recurrence_date, assigned_to, assigned_to_type, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @template_set_id, @template_set_name, @person_id, @emr_person_id, @patient_first_name, @patient_last_name, " +
+                "@nx_practice_id, @emr_practice_id, @proxy_id, @encounter_id, @current_state, @date_assigned, @date_completed, @date_imported, @date_revoked, " +
+                "@date_of_next_recurrence, @recurrence_days, @next_recurrence_date, @assigned_to, @assigned_to_type, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE template_assignment SET name = @Name, template_set_id = @template_set_id, template_set_name = @template_set_name, person_id = @person_id, " +
+                "emr_person_id = @emr_person_id, patient_first_name = @patient_first_name, patient_last_name = @patient_last_name, nx_practice_id = @nx_practice_id, " +
+                "emr_practice_id = @emr_practice_id, proxy_id = @proxy_id, encounter_id = @encounter_id, current_state = @current_state, date_assigned = @date_assigned, " +
+                "date_completed = @date_completed, date_imported = @date_imported, date_revoked = @date_revoked, date_of_next_recurrence = @date_of_next_recurrence, " +
+                "recurrence_days = @recurrence_days, next_recurrence_date = @next_recurrence_date, assigned_to = @assigned_to, assigned_to_type = @assigned_to_type, " +
+                "delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            System.Collections.Generic.List<SmartParam> parms = new System.Collections.Generic.List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@template_set_id", TemplateSetId ?? string.Empty));
+            parms.Add(new SmartParam("@template_set_name", TemplateSetName));
+            parms.Add(new SmartParam("@person_id", PersonId));
+            parms.Add(new SmartParam("@emr_person_id", EMRPersonID));
+            parms.Add(new SmartParam("@patient_first_name", PatientFirstName));
+            parms.Add(new SmartParam("@patient_last_name", PatientLastName));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId));
+            parms.Add(new SmartParam("@emr_practice_id", EMRPracticeId));
+            parms.Add(new SmartParam("@proxy_id", ProxyId));
+            parms.Add(new SmartParam("@encounter_id", EncounterId));
+            parms.Add(new SmartParam("@current_state", (int)CurrentState));
+            parms.Add(new SmartParam("@date_assigned", DateAssigned));
+            parms.Add(new SmartParam("@date_completed", DateCompleted));
+            parms.Add(new SmartParam("@date_imported", DateImported));
+            parms.Add(new SmartParam("@date_revoked", DateRevoked));
+            parms.Add(new SmartParam("@date_of_next_recurrence", DateOfNextRecurrence));
+            parms.Add(new SmartParam("@recurrence_days", RecurrenceDays));
+            parms.Add(new SmartParam("@next_recurrence_date", NextRecurrenceDate));
+            parms.Add(new SmartParam("@assigned_to", AssignedTo));
+            parms.Add(new SmartParam("@assigned_to_type", (int)AssignedToType));
+            return parms.ToArray();
         }
 
         /// <summary>

@@ -5,7 +5,7 @@ using GalraNo.NextMD.Data;
 
 namespace GalraNo.GaldaRel.Practice
 {
-    /// <summary>The templates of a template set, in their order (table template_set_member).</summary>
+    /// <summary>The templates of a template set, in their order (table nx_template_set_member).</summary>
     [Serializable]
     public partial class GaldaRelTemplateMemberCollection : NGWebArrayList<GaldaRelTemplateSetMember>
     {
@@ -16,7 +16,7 @@ namespace GalraNo.GaldaRel.Practice
         { }
 
         public GaldaRelTemplateMemberCollection(ClientDatabaseConnection cdb, string templateSetId)
-            : base(cdb, "SELECT * FROM template_set_member WHERE template_set_id = @template_set_id AND delete_ind = 'N'",
+            : base(cdb, "SELECT * FROM nx_template_set_member WHERE template_set_id = @template_set_id AND delete_ind = 'N'",
                 new SmartParam("@template_set_id", templateSetId))
         {
             SortByOrder();

@@ -6,7 +6,7 @@ using GalraNo.NextMD.Data;
 namespace GalraNo.GaldaRel.Templates
 {
     // What the template screens read and set on a practice's template set besides: its templates
-    // (table template_set_member), its routing, its recurrence, and its publishing to the portal.
+    // (table nx_template_set_member), its routing, its recurrence, and its publishing to the portal.
     public partial class GaldaRelTemplateSet
     {
         public string NXPracticeID
@@ -19,7 +19,13 @@ namespace GalraNo.GaldaRel.Templates
         public bool Default { get; set; }
         public string SubCategoryId { get; set; }
         public string OnlineIdentityId { get; set; }
-        public bool PrepopulateDemographicTemplates { get; set; }
+        /// <summary>The set's demographic prefill (PrepopulateDemographicData) under the name the template editor gives it.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool PrepopulateDemographicTemplates
+        {
+            get { return PrepopulateDemographicData; }
+            set { PrepopulateDemographicData = value; }
+        }
         public bool Recurring { get; set; }
         public int RecurrenceInterval { get; set; }
         public GaldaRelTemplateSetRecurranceIntervals RecurrenceFrequency { get; set; }

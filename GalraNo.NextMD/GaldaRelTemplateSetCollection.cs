@@ -8,7 +8,7 @@ namespace GalraNo.GaldaRel.Templates
     public partial class GaldaRelTemplateSetCollection : NGWebArrayList<GaldaRelTemplateSet>
     {
         public GaldaRelTemplateSetCollection(ClientDatabaseConnection cdb, bool includeDeleted)
-            : base(cdb, "SELECT * FROM template_set" + (includeDeleted ? string.Empty : " WHERE delete_ind = 'N'") + " ORDER BY name")
+            : base(cdb, "SELECT * FROM nx_template_set" + (includeDeleted ? string.Empty : " WHERE delete_ind = 'N'") + " ORDER BY name")
         { }
     }
 }

@@ -8,7 +8,7 @@ namespace GalraNo.GaldaRel.Practice
     /// A template of a template set (138 declares the same class in PortalHandlerObjects.cs: partial here):
     /// the EHR template, its place in the set and the template itself, compressed.
     /// </summary>
-    public partial class GaldaRelTemplateSetMember : NGWebObject
+    public partial class GaldaRelTemplateSetMember : GalraNo.GaldaRel.Core.NGWebRowObject
     {
         /// <summary>A new member for an EHR template of the catalogue.</summary>
         public GaldaRelTemplateSetMember(EMRTemplateName template)

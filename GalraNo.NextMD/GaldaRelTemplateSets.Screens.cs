@@ -9,7 +9,7 @@ namespace GalraNo.GaldaRel.Templates
     public partial class GaldaRelTemplateSetCollection
     {
         public GaldaRelTemplateSetCollection(ClientDatabaseConnection cdb, string templateSetId)
-            : base(cdb, "SELECT * FROM template_set WHERE row_id = @row_id", new SmartParam("@row_id", templateSetId ?? string.Empty))
+            : base(cdb, "SELECT * FROM nx_template_set WHERE row_id = @row_id", new SmartParam("@row_id", templateSetId ?? string.Empty))
         { }
     }
 

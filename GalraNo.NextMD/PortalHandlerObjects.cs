@@ -222,7 +222,7 @@ namespace GalraNo.GaldaRel.Practice
 
     [Serializable] public class LanteToProvider : NGWebObject { }
     [Serializable]
-    public partial class GaldaRelTemplateSetMember : NGWebObject
+    public partial class GaldaRelTemplateSetMember : GalraNo.GaldaRel.Core.NGWebRowObject
     {
         public GaldaRelTemplateSetMember()
         { }
@@ -236,24 +236,53 @@ namespace GalraNo.GaldaRel.Practice
 
         protected override bool SetValue(int index, ref IDataReader reader)
         {
-            if (reader.GetName(index).Trim().ToUpper() == "EMR_TEMPLATE_ID")
+            switch (reader.GetName(index).Trim().ToUpper())
             {
-                EMRTemplateId = Convert.ToString(ExtractField(reader, index));
-                return true;
+                case "EMR_TEMPLATE_ID":
+                    EMRTemplateId = Convert.ToString(ExtractField(reader, index));
+                    return true;
+                case "MEMBER_ORDER":
+                    Order = Convert.ToInt32(ExtractField(reader, index) ?? 0);
+                    return true;
             }
             return base.SetValue(index, ref reader);
         }
 
-        /// <summary>Not stored: the files give no table of a template set's members. Save answers false with this reason.</summary>
+        /// <summary>Stored in nx_template_set_member, which the assignment of a set reads back.</summary>
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_template_set_member WHERE row_id = @Id";
+        }
+
         protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            throw new NotSupportedException("A template set member is not stored: no source gives the table of template set members.");
+            return "INSERT INTO nx_template_set_member (row_id, name, template_set_id, emr_template_id, emr_template_name, member_order, compressed_template_data, " +
+                "delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) VALUES (@Id, @Name, @template_set_id, @emr_template_id, @emr_template_name, " +
+                "@member_order, @compressed_template_data, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_template_set_member SET name = @Name, template_set_id = @template_set_id, emr_template_id = @emr_template_id, emr_template_name = @emr_template_name, " +
+                "member_order = @member_order, compressed_template_data = @compressed_template_data, delete_ind = @delete_ind, modified_by = @modified_by, " +
+                "modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@template_set_id", TemplateSetId));
+            parms.Add(new SmartParam("@emr_template_id", EMRTemplateId));
+            parms.Add(new SmartParam("@emr_template_name", EMRTemplateName));
+            parms.Add(new SmartParam("@member_order", Order));
+            parms.Add(new SmartParam("@compressed_template_data", CompressedTemplateData));
+            return parms.ToArray();
         }
     }
 
     /// <summary>A patient's copy of a template: its data and state.</summary>
     [Serializable]
-    public partial class GaldaRelPatientTemplateData : NGWebObject
+    public partial class GaldaRelPatientTemplateData : GalraNo.GaldaRel.Core.NGWebRowObject
     {
         public GaldaRelPatientTemplateData()
         { }
@@ -276,10 +305,36 @@ namespace GalraNo.GaldaRel.Practice
 
         public GaldaRelTemplateState CurrentState { get; set; }
 
-        /// <summary>Not stored: the files give no table of patients' template data. Save answers false with this reason.</summary>
+        /// <summary>Stored in nx_patient_template_data, which the import screen reads back by assignment.</summary>
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_patient_template_data WHERE row_id = @Id";
+        }
+
         protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            throw new NotSupportedException("A patient's template data is not stored: no source gives the table of patients' template data.");
+            return "INSERT INTO nx_patient_template_data (row_id, name, member_id, assignment_id, nx_patient_id, data, current_state, import_date, " +
+                "delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) VALUES (@Id, @Name, @member_id, @assignment_id, @nx_patient_id, @data, " +
+                "@current_state, @import_date, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_patient_template_data SET name = @Name, member_id = @member_id, assignment_id = @assignment_id, nx_patient_id = @nx_patient_id, data = @data, " +
+                "current_state = @current_state, import_date = @import_date, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp " +
+                "WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@member_id", MemberId));
+            parms.Add(new SmartParam("@assignment_id", AssignmentId));
+            parms.Add(new SmartParam("@nx_patient_id", NXPatientID));
+            parms.Add(new SmartParam("@data", Data));
+            parms.Add(new SmartParam("@current_state", (int)CurrentState));
+            parms.Add(new SmartParam("@import_date", ImportDate));
+            return parms.ToArray();
         }
     }
     [Serializable] public class PatientPreferredPharmacy : NGWebObject { }

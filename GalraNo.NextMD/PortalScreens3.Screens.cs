@@ -197,7 +197,7 @@ namespace GalraNo.GaldaRel.Templates
     public partial class GaldaRelTemplateSetCollection
     {
         public GaldaRelTemplateSetCollection(ClientDatabaseConnection cdb, GaldaRelPractice practice)
-            : base(cdb, "SELECT * FROM template_set WHERE nx_practice_id = @nx_practice_id AND delete_ind = 'N' ORDER BY name",
+            : base(cdb, "SELECT * FROM nx_template_set WHERE nx_practice_id = @nx_practice_id AND delete_ind = 'N' ORDER BY name",
                 new SmartParam("@nx_practice_id", practice.Id))
         { }
     }
