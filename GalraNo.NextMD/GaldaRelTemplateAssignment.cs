@@ -16,7 +16,7 @@ namespace GalraNo.GaldaRel.Templates
     [Serializable]
     public partial class GaldaRelTemplateAssignment : NGWebRowObject
     {
-        public const string RecurrenceMessageType = "RECURRING_TEMPLATE";
+        public const string RecurrenceMessageType = "POLICYASGN";
 
         public GaldaRelTemplateAssignment()
         { }
@@ -103,6 +103,12 @@ namespace GalraNo.GaldaRel.Templates
             return parms.ToArray();
         }
 
+        /// <summary>Sends the assignment to the patient's portal (message POLICYASGN).</summary>
+        public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            return PortalExport.Export(cdb, this, "POLICYASGN", NxPracticeId, currentUser);
+        }
+
         /// <summary>
         /// Sends the set to the patient (an export message carrying the assignment and the set's name) and
         /// moves the next recurrence on by the assignment's days; an exception where the message could not be saved.
@@ -119,6 +125,7 @@ namespace GalraNo.GaldaRel.Templates
             GaldaRelExportMessage message = new GaldaRelExportMessage
             {
                 Type = RecurrenceMessageType,
+                MessageTypeGUID = PortalExport.PortalMessageTypeGuid,
                 NXPracticeGUID = NxPracticeId,
                 Message = xml
             };

@@ -47,6 +47,23 @@ namespace GalraNo.GaldaRel.Templates
             set { m_Templates = value; }
         }
 
+        /// <summary>Saves the set, then each of its templates (one the editor removed is stored as deleted).</summary>
+        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            if (!base.Save(cdb, currentUser))
+                return false;
+            foreach (GaldaRelTemplateSetMember member in Templates)
+            {
+                member.TemplateSetId = Id;
+                if (!member.Save(cdb, currentUser))
+                {
+                    LastErrorMessage = member.LastErrorMessage;
+                    return false;
+                }
+            }
+            return true;
+        }
+
         /// <summary>Reads the set's templates.</summary>
         public void FetchChildRecords(ClientDatabaseConnection cdb)
         {
@@ -69,13 +86,13 @@ namespace GalraNo.GaldaRel.Templates
             return copy;
         }
 
-        /// <summary>Sends the set and its templates to the portal (export message TEMPLATE_SET); warnings are kept in Warnings.</summary>
+        /// <summary>Sends the set and its templates to the portal (export message POLICYUPLD, which 138's policy upload takes); warnings are kept in Warnings.</summary>
         public void Publish(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
             Warnings = string.Empty;
             if (Templates.Count == 0)
                 Warnings = "The template set holds no template.";
-            if (!GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "TEMPLATE_SET", NxPracticeId, currentUser))
+            if (!GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "POLICYUPLD", NxPracticeId, currentUser))
                 throw new Exception(LastErrorMessage);
         }
     }
