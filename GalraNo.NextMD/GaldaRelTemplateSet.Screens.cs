@@ -6,7 +6,7 @@ using GalraNo.NextMD.Data;
 namespace GalraNo.GaldaRel.Templates
 {
     // What the template screens read and set on a practice's template set besides: its templates
-    // (table template_set_member), its routing, its recurrence, and its publishing to the portal.
+    // (table nx_template_set_member), its routing, its recurrence, and its publishing to the portal.
     public partial class GaldaRelTemplateSet
     {
         public string NXPracticeID
@@ -19,7 +19,13 @@ namespace GalraNo.GaldaRel.Templates
         public bool Default { get; set; }
         public string SubCategoryId { get; set; }
         public string OnlineIdentityId { get; set; }
-        public bool PrepopulateDemographicTemplates { get; set; }
+        /// <summary>The set's demographic prefill (PrepopulateDemographicData) under the name the template editor gives it.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool PrepopulateDemographicTemplates
+        {
+            get { return PrepopulateDemographicData; }
+            set { PrepopulateDemographicData = value; }
+        }
         public bool Recurring { get; set; }
         public int RecurrenceInterval { get; set; }
         public GaldaRelTemplateSetRecurranceIntervals RecurrenceFrequency { get; set; }
@@ -39,6 +45,23 @@ namespace GalraNo.GaldaRel.Templates
                 return m_Templates;
             }
             set { m_Templates = value; }
+        }
+
+        /// <summary>Saves the set, then each of its templates (one the editor removed is stored as deleted).</summary>
+        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            if (!base.Save(cdb, currentUser))
+                return false;
+            foreach (GaldaRelTemplateSetMember member in Templates)
+            {
+                member.TemplateSetId = Id;
+                if (!member.Save(cdb, currentUser))
+                {
+                    LastErrorMessage = member.LastErrorMessage;
+                    return false;
+                }
+            }
+            return true;
         }
 
         /// <summary>Reads the set's templates.</summary>
@@ -63,13 +86,13 @@ namespace GalraNo.GaldaRel.Templates
             return copy;
         }
 
-        /// <summary>Sends the set and its templates to the portal (export message TEMPLATE_SET); warnings are kept in Warnings.</summary>
+        /// <summary>Sends the set and its templates to the portal (export message POLICYUPLD, which 138's policy upload takes); warnings are kept in Warnings.</summary>
         public void Publish(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
             Warnings = string.Empty;
             if (Templates.Count == 0)
                 Warnings = "The template set holds no template.";
-            if (!GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "TEMPLATE_SET", NxPracticeId, currentUser))
+            if (!GalraNo.GaldaRel.Messages.PortalExport.Export(cdb, this, "POLICYUPLD", NxPracticeId, currentUser))
                 throw new Exception(LastErrorMessage);
         }
     }
