@@ -9,18 +9,6 @@ Module modFinancialSetupsStandIn
         Throw New NotSupportedException("The " & sSetup & " report definition is not available.")
     End Sub
 
-    Public Sub NGSetupMonthlyTransDetailPrimaryPayer()
-        NotAvailable("monthly transaction detail by primary payer")
-    End Sub
-
-    Public Sub NGSetupMonthlyTransSummary()
-        NotAvailable("monthly transaction summary")
-    End Sub
-
-    Public Sub NGSetupMonthlyTransSummaryPrimaryPayer()
-        NotAvailable("monthly transaction summary by primary payer")
-    End Sub
-
     Public Sub NGSetupTransactionEncounterPayer(ByVal sType As String)
         NotAvailable("transactions by encounter payer")
     End Sub
