@@ -263,6 +263,9 @@ Friend Module modMonthlyTransSql
             For Each sPiece In GroupByPieces(gacColumns(i).ColumnGroupByName)
                 sCol = BareColumn(sPiece)
                 If Not oTargets.Contains(sCol) Then
+                    ' The report's own groups (practice, location, rendering provider) head its sections whether
+                    ' or not they are columns too: written in brackets, the designer leaves them in.
+                    If gacColumns(i).ColumnGroupBy Then sPiece = "(" & sPiece & ")"
                     oTargets.Add(sCol)
                     oItems.Add(sPiece)
                     oGroup.Add(sPiece)
