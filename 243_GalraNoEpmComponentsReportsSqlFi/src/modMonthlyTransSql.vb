@@ -114,14 +114,13 @@ Friend Module modMonthlyTransSql
         gacTempTbls(5).TempTblType = TempTableTypes.Payer
 
         ' Each column's fill goes to the last step its SQLStatement names; the summary step follows the last of them.
-        ReDim asSets(0)
         For i = 1 To UBound(gacColumns)
             iStep = ColumnStep(gacColumns(i).SQLStatement)
             If iStep > iLast Then iLast = iStep
         Next i
         ReDim asSets(iLast + 1)
         For i = 1 To UBound(gacColumns)
-            sSQL = ColumnSets(FirstField(gacColumns(i).FilterColumn), bPrimaryPayer)
+            sSQL = ColumnSets(FirstField(gacColumns(i).FilterColumn))
             If sSQL <> vbNullString Then
                 ' 5: the columns that no step names, filled on every report.
                 iStep = ColumnStep(gacColumns(i).SQLStatement)
@@ -367,7 +366,7 @@ Friend Module modMonthlyTransSql
     ''' The assignments that fill the column of that (first) filter field and the id it is grouped by, from the work
     ''' table's row; none for the columns the inserts fill.
     ''' </summary>
-    Private Function ColumnSets(ByVal sColumn As String, ByVal bPrimaryPayer As Boolean) As String
+    Private Function ColumnSets(ByVal sColumn As String) As String
         Dim sSelfPay As String
         Dim sSuffix As String
         Dim sAge As String
