@@ -46,6 +46,7 @@ Friend Module modMonthlyTransSql
         "rvu5 float null, rvu5_total float null, rvu6 float null, rvu6_total float null, rvu7 float null, rvu7_total float null, rvu8 float null, rvu8_total float null, " &
         "quantity numeric(19,2) null, charge_count integer null, charge_amt money null, adjustment_count integer null, adjustment_amt money null, payment_count integer null, " &
         "payment_amt money null, refund_count integer null, refund_amt money null, tran_code_count integer null, tran_amt money null, deductible_amt money null, " &
+        "trans_id uniqueidentifier null, adjustment_trans_id uniqueidentifier null, payment_trans_id uniqueidentifier null, refund_trans_id uniqueidentifier null, " &
         "outsource_ind char(1) null, outsource_date char(8) null, outsource_agency_id uniqueidentifier null, outsource_agency_desc varchar(40) null, " &
         "ud_demo1_id uniqueidentifier null, ud_demo1 varchar(100) null, ud_demo2_id uniqueidentifier null, ud_demo2 varchar(100) null, ud_demo3_id uniqueidentifier null, " &
         "ud_demo3 varchar(100) null, ud_demo4_id uniqueidentifier null, ud_demo4 varchar(100) null, ud_demo5_id uniqueidentifier null, ud_demo5 varchar(100) null, " &
@@ -69,9 +70,12 @@ Friend Module modMonthlyTransSql
         "primary_dental_prov_id uniqueidentifier null, primary_dental_prov_name varchar(75) null, prim_enc_rate_sim varchar(13) null, prim_enc_rate_amt numeric(19,2) null, " &
         "sec_enc_rate_sim varchar(13) null, sec_enc_rate_amt numeric(19,2) null, ter_enc_rate_sim varchar(13) null, ter_enc_rate_amt numeric(19,2) null"
 
-    ' The summed columns of the summary step; every other column that is no group by name takes its group's value.
-    Private ReadOnly masSumCols As String() = {"charge_count", "charge_amt", "adjustment_count", "adjustment_amt", "payment_count", "payment_amt", "refund_count",
-        "refund_amt", "tran_code_count", "tran_amt", "quantity", "rvu1_total", "rvu2_total", "rvu3_total", "rvu4_total", "rvu5_total", "rvu6_total", "rvu7_total", "rvu8_total"}
+    ' The summed columns of the summary step, and the counted ones (each transaction once, by the work table's column
+    ' of its id); every other column that is no group by name takes its group's value.
+    Private ReadOnly masSumCols As String() = {"charge_count", "charge_amt", "adjustment_amt", "payment_amt", "refund_amt", "tran_amt", "quantity",
+        "rvu1_total", "rvu2_total", "rvu3_total", "rvu4_total", "rvu5_total", "rvu6_total", "rvu7_total", "rvu8_total"}
+    Private ReadOnly masCountCols As String(,) = {{"adjustment_count", "adjustment_trans_id"}, {"payment_count", "payment_trans_id"},
+        {"refund_count", "refund_trans_id"}, {"tran_code_count", "trans_id"}}
 
     Private msTbl As String
 
@@ -158,20 +162,21 @@ Friend Module modMonthlyTransSql
             gacTransTS(3).Sql = sSQL
         End If
 
-        '4. The posted line items, each counted and summed under its transaction's type, with its charge.
+        '4. The posted line items, each summed (and its transaction counted) under its transaction's type, with its charge.
         sSQL = "INSERT INTO " & msTbl & " (practice_id, practice_name, source_id, source_type, charge_id, person_id, location_id, rendering_provider_id, chg_referring_id, " &
             "payer_id, financial_class, contracted_payer_ind, service_item_lib_id, service_item_id, begin_date_of_service, icd9cm_code_id, icd9cm_code_id_2, icd9cm_code_id_3, " &
             "icd9cm_code_id_4, icd9cm_code_desc, icd9cm_code_desc_2, icd9cm_code_desc_3, icd9cm_code_desc_4, unit_price, quantity, place_of_service, outsource_ind, " &
-            "outsource_date, outsource_agency_id, deductible_amt, type, tran_code_id, charge_amt, adjustment_count, adjustment_amt, payment_count, payment_amt, refund_count, " &
-            "refund_amt, tran_code_count, tran_amt) "
+            "outsource_date, outsource_agency_id, deductible_amt, type, tran_code_id, charge_amt, trans_id, adjustment_trans_id, adjustment_amt, payment_trans_id, payment_amt, " &
+            "refund_trans_id, refund_amt, tran_amt) "
         sSQL = sSQL & "SELECT td.practice_id, pm.practice_name, td.source_id, td.source_type, td.charge_id, t.person_id, c.location_id, c.rendering_id, c.referring_id, " &
             IIf(bPrimaryPayer, "pe.cob1_payer_id", "t.payer_id").ToString() & ", py.financial_class, py.contracted_payer_ind, c.service_item_lib_id, c.service_item_id, " &
             "c.begin_date_of_service, c.icd9cm_code_id, c.icd9cm_code_id_2, c.icd9cm_code_id_3, c.icd9cm_code_id_4, c.icd9cm_code_desc, c.icd9cm_code_desc_2, c.icd9cm_code_desc_3, " &
             "c.icd9cm_code_desc_4, c.unit_price, " & IIf(bTranCode, "c.quantity", "null").ToString() & ", c.place_of_service, c.outsource_ind, " &
             gcODBC.GetDBConvert("c.outsource_date", "char(8)", "YYYYMMDD") & ", c.outsource_agency_id, td.deduct_amt, t.type, t.tran_code_id, " &
             IIf(bTranCode, "c.amt", "null").ToString() & ", " &
-            "CASE WHEN t.type = 'A' THEN 1 END, CASE WHEN t.type = 'A' THEN td.adj_amt END, CASE WHEN t.type = 'C' THEN 1 END, CASE WHEN t.type = 'C' THEN td.paid_amt END, " &
-            "CASE WHEN t.type = 'R' THEN 1 END, CASE WHEN t.type = 'R' THEN td.paid_amt END, 1, isnull(td.paid_amt,0) + isnull(td.adj_amt,0) "
+            "t.trans_id, CASE WHEN t.type = 'A' THEN t.trans_id END, CASE WHEN t.type = 'A' THEN td.adj_amt END, CASE WHEN t.type = 'C' THEN t.trans_id END, " &
+            "CASE WHEN t.type = 'C' THEN td.paid_amt END, CASE WHEN t.type = 'R' THEN t.trans_id END, CASE WHEN t.type = 'R' THEN td.paid_amt END, " &
+            "isnull(td.paid_amt,0) + isnull(td.adj_amt,0) "
         sSQL = sSQL & "FROM trans_detail td JOIN transactions t ON td.trans_id = t.trans_id LEFT OUTER JOIN charges c ON td.charge_id = c.charge_id " &
             "LEFT OUTER JOIN patient_encounter pe ON td.source_id = pe.enc_id and td.source_type = 'V' " &
             "LEFT OUTER JOIN payer_mstr py ON " & IIf(bPrimaryPayer, "pe.cob1_payer_id", "t.payer_id").ToString() & " = py.payer_id, practice pm "
@@ -244,8 +249,8 @@ Friend Module modMonthlyTransSql
 
     ''' <summary>
     ''' INSERT INTO the summary table SELECT ... FROM the work table GROUP BY ...: each piece of a column's group by name
-    ''' as it is written (the designer finds it there by its text), each other column of the catalogue summed or taken
-    ''' from its group.
+    ''' as it is written (the designer finds it there by its text), each other column of the catalogue summed, counted or
+    ''' taken from its group.
     ''' </summary>
     Private Function SummaryStep(ByVal sSumTbl As String, ByVal sDtlAlias As String) As String
         Dim i As Short
@@ -277,6 +282,9 @@ Friend Module modMonthlyTransSql
                 If sCol <> vbNullString AndAlso Not oTargets.Contains(sCol) Then
                     oTargets.Add(sCol)
                     oItems.Add(IIf(Array.IndexOf(masSumCols, sCol) >= 0, "sum(", "max(").ToString() & sCol & ")")
+                    For iCount As Integer = 0 To UBound(masCountCols, 1)
+                        If masCountCols(iCount, 0) = sCol Then oItems(oItems.Count - 1) = "count(distinct " & masCountCols(iCount, 1) & ")"
+                    Next
                 End If
             Next
         Next i
