@@ -128,16 +128,20 @@ Public Class Issue51MonthlySummaryTests
     End Sub
 
     ' Transaction summary with transaction code by primary payer: posted in March 2025 with Acme picked on the payer
-    ' tab, Acme's encounter's March payment and adjustment, each under its type and code with its count and amount.
+    ' tab, Acme's encounter's March payment (here with a second line item of 5.00, on a second charge) and adjustment,
+    ' each under its type and code with its count (the payment once) and amount.
     <Fact>
     Public Sub TransactionDetailByPrimaryPayerNarrowedByPostDatesAndAPickedPayer()
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, quantity, amt, pat_amt, status, begin_date_of_service, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'OV2', 1, 20, 0, 'U', '2025-03-05', '2025-03-05')",
+             Id("f", 5), Practice, Id("e", 1), New Guid(Cora), New Guid(Gamma))
+        Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, paid_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', -5, 'Y')", Id("9", 1), Id("f", 5), Practice, Id("e", 1))
         Dim report = RunReport(AddressOf modReportListings.MMRptMonthlyTransDetailPrimaryPayer, MarchAndTab(13), dialog:=Pick(Acme))
         Assert.Empty(report.Messages)
         Dim rows = report.Rows.Where(Function(r) r(report.Columns.IndexOf("Tran Cd")) <> "").OrderBy(Function(r) r(report.Columns.IndexOf("Tran Cd"))).ToList()
         Assert.Equal({"Insurance Payment 9563", "Writeoff 9563"}, rows.Select(Function(r) r(report.Columns.IndexOf("Tran Cd"))))
         Assert.Equal({"Payments", "Adjustments"}, rows.Select(Function(r) r(report.Columns.IndexOf("Type"))))
         Assert.Equal({"1", "1"}, rows.Select(Function(r) r(report.Columns.IndexOf("Count"))))
-        Assert.Equal({"-$60.00", "-$15.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("Tran Amt"))))
+        Assert.Equal({"-$65.00", "-$15.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("Tran Amt"))))
     End Sub
 
 End Class
