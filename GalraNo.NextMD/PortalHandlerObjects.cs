@@ -197,10 +197,31 @@ namespace GalraNo.GaldaRel.Practice
 
         public GaldaRelPatient Patient { get; set; }
 
-        /// <summary>Not stored: the files give no table of patients' enrolment results. Save answers false with this reason.</summary>
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_enrollment_result WHERE row_id = @Id";
+        }
+
         protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            throw new NotSupportedException("A patient-driven enrollment result is not stored: no source gives the table of enrollment results.");
+            return "INSERT INTO nx_enrollment_result (row_id, nx_practice_id, person_id, temp_person_id, accepted_ind, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @nx_practice_id, @person_id, @temp_person_id, @accepted_ind, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_enrollment_result SET nx_practice_id = @nx_practice_id, person_id = @person_id, temp_person_id = @temp_person_id, accepted_ind = @accepted_ind, " +
+                "delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new SmartParam("@temp_person_id", TempPersonId ?? string.Empty));
+            parms.Add(new SmartParam("@accepted_ind", IsEnrollmentAccepted ? "Y" : "N"));
+            return parms.ToArray();
         }
     }
 
@@ -213,10 +234,29 @@ namespace GalraNo.GaldaRel.Practice
 
         public string TempResetPasswordURL { get; set; }
 
-        /// <summary>Not stored: the files give no table of password resets. Save answers false with this reason.</summary>
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_password_reset WHERE row_id = @Id";
+        }
+
         protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            throw new NotSupportedException("A password reset is not stored: no source gives the table of password resets.");
+            return "INSERT INTO nx_password_reset (row_id, nx_patient_id, temp_reset_password_url, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @nx_patient_id, @temp_reset_password_url, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_password_reset SET nx_patient_id = @nx_patient_id, temp_reset_password_url = @temp_reset_password_url, delete_ind = @delete_ind, " +
+                "modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_patient_id", NxPatientId ?? string.Empty));
+            parms.Add(new SmartParam("@temp_reset_password_url", TempResetPasswordURL ?? string.Empty));
+            return parms.ToArray();
         }
     }
 
@@ -406,10 +446,37 @@ namespace GalraNo.GaldaRel.Statements
             return string.Join("|", new string[] { "PAY", NxPracticeId, PersonId, AccountId, ConfirmationCode, PaymentMethod, LastFourDigit, Amount });
         }
 
-        /// <summary>Not stored: the files give no table of statement payments. Save answers false with this reason.</summary>
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_statement_payment WHERE row_id = @Id";
+        }
+
         protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            throw new NotSupportedException("A statement payment is not stored: no source gives the portal's statement payment table.");
+            return "INSERT INTO nx_statement_payment (row_id, nx_practice_id, person_id, account_id, confirmation_code, payment_method, last_four_digit, amount, " +
+                "delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @nx_practice_id, @person_id, @account_id, @confirmation_code, @payment_method, @last_four_digit, @amount, " +
+                "@delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_statement_payment SET nx_practice_id = @nx_practice_id, person_id = @person_id, account_id = @account_id, confirmation_code = @confirmation_code, " +
+                "payment_method = @payment_method, last_four_digit = @last_four_digit, amount = @amount, delete_ind = @delete_ind, " +
+                "modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new SmartParam("@account_id", AccountId ?? string.Empty));
+            parms.Add(new SmartParam("@confirmation_code", ConfirmationCode ?? string.Empty));
+            parms.Add(new SmartParam("@payment_method", PaymentMethod ?? string.Empty));
+            parms.Add(new SmartParam("@last_four_digit", LastFourDigit ?? string.Empty));
+            parms.Add(new SmartParam("@amount", Amount ?? string.Empty));
+            return parms.ToArray();
         }
     }
 
@@ -420,12 +487,6 @@ namespace GalraNo.GaldaRel.Statements
         public string NXPracticeId { get; set; }
 
         public string MerchantAccountNumber { get; set; }
-
-        /// <summary>Not stored: the files give no table of payment provider settings. Save answers false with this reason.</summary>
-        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
-        {
-            throw new NotSupportedException("A payment provider configuration is not stored: no source gives the payment provider settings table.");
-        }
     }
 }
 
@@ -448,10 +509,35 @@ namespace GalraNo.GaldaRel.InstantMedicalHistory
         /// <summary>The complaint (form) the questionnaire is for.</summary>
         public string Complaint { get; set; }
 
-        /// <summary>Not stored: the files give no table of questionnaire states. Save answers false with this reason.</summary>
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_questionnaire_state WHERE row_id = @Id";
+        }
+
         protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            throw new NotSupportedException("A questionnaire state is not stored: no source gives the questionnaire state table.");
+            return "INSERT INTO nx_questionnaire_state (row_id, nx_patient_id, nx_practice_id, practice_id, provider_id, location_id, complaint, " +
+                "delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @nx_patient_id, @nx_practice_id, @practice_id, @provider_id, @location_id, @complaint, " +
+                "@delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_questionnaire_state SET nx_patient_id = @nx_patient_id, nx_practice_id = @nx_practice_id, practice_id = @practice_id, provider_id = @provider_id, " +
+                "location_id = @location_id, complaint = @complaint, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_patient_id", NXPatientID ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NXPracticeID ?? string.Empty));
+            parms.Add(new SmartParam("@practice_id", PracticeID ?? string.Empty));
+            parms.Add(new SmartParam("@provider_id", ProviderId ?? string.Empty));
+            parms.Add(new SmartParam("@location_id", LocationId ?? string.Empty));
+            parms.Add(new SmartParam("@complaint", Complaint ?? string.Empty));
+            return parms.ToArray();
         }
     }
 

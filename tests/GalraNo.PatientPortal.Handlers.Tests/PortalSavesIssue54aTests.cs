@@ -1,0 +1,130 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Xml.Serialization;
+using GalraNo.Core;
+using GalraNo.Data;
+using GalraNo.GaldaRel.Contracts;
+using GalraNo.GaldaRel.Data;
+using GalraNo.GaldaRel.Engines;
+using GalraNo.GaldaRel.InstantMedicalHistory;
+using GalraNo.GaldaRel.Messages;
+using GalraNo.GaldaRel.Practice;
+using GalraNo.GaldaRel.Statements;
+using GalraNo.NextMD.Messages;
+using Xunit;
+
+namespace GalraNo.PatientPortal.Handlers.Tests
+{
+    // Issue 54 (first half): a portal message handed to its handler (138) as the queue processor builds it, on
+    // the server and the client side; the base processor saves the message's object, which stores its row.
+    public class PortalSavesIssue54aTests : IDisposable
+    {
+        private const string Dsn = "Interface58UD2";
+        private const string User = "testuser";
+        private const string Password = "<password>";
+        private const string PortalGuid = "A008110D-5C45-4753-A286-0C88DAD7526A";
+        private const string Row = "5A54A000-0000-4000-8000-0000000000A1";
+        private const string Practice = "5A54A000-0000-4000-8000-0000000000B1";
+        private const string Person = "5A54A000-0000-4000-8000-0000000000C1";
+
+        private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2" };
+        private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
+            "nx_questionnaire_state", "nx_statement" };
+
+        public PortalSavesIssue54aTests()
+        {
+            Clean();
+        }
+
+        public void Dispose()
+        {
+            Clean();
+        }
+
+        private static DatabaseClient Db()
+        {
+            return new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Handlers.Tests"), Dsn, User, Password);
+        }
+
+        private static void Clean()
+        {
+            using (var db = Db())
+            {
+                foreach (string type in Types)
+                    db.ExecuteNonQuery("DELETE FROM portal_message WHERE message_type = @type", new SmartParam("@type", type));
+                foreach (string table in Tables)
+                    db.ExecuteNonQuery("DELETE FROM " + table + " WHERE row_id = @id", new SmartParam("@id", Row));
+            }
+        }
+
+        public static IEnumerable<object[]> Messages()
+        {
+            foreach (bool server in new[] { true, false })
+            {
+                yield return new object[] { "SLFENR_RES", server, new GaldaRelPatientDrivenEnrollResult { Id = Row, NxPracticeId = Practice, PersonId = Person,
+                    TempPersonId = "5A54A000-0000-4000-8000-0000000000D1", IsEnrollmentAccepted = true },
+                    "SELECT nx_practice_id || person_id || temp_person_id || accepted_ind FROM nx_enrollment_result WHERE row_id = @id",
+                    Practice + Person + "5A54A000-0000-4000-8000-0000000000D1Y" };
+                yield return new object[] { "RSETPWD2", server, new GaldaRelPasswordReset { Id = Row, NxPatientId = Person,
+                    TempResetPasswordURL = "https://portal.example/reset?tempid=PA54A" },
+                    "SELECT nx_patient_id || temp_reset_password_url FROM nx_password_reset WHERE row_id = @id",
+                    Person + "https://portal.example/reset?tempid=PA54A" };
+                yield return new object[] { "PRP_CFG", server, new NGWebPaymentProviderConfig { Id = Row, NXPracticeId = Practice, MerchantAccountNumber = "PA54A-MERCHANT",
+                    PaymentProviderId = "5A54A000-0000-4000-8000-0000000000E1", PaymentMethods = AcceptedPaymentMethods.Visa | AcceptedPaymentMethods.Amex, Attribute2 = "PA54A-ATTR2" },
+                    "SELECT merchant_account_number || payment_provider_id || payment_methods || attribute2 FROM ngweb_payment_provider_config WHERE row_id = @id AND nx_practice_id = @practice",
+                    "PA54A-MERCHANT5A54A000-0000-4000-8000-0000000000E15PA54A-ATTR2" };
+                yield return new object[] { "SEND_IMH", server, new NGWebQuestionnaireState { Id = Row, NXPatientID = Person, NXPracticeID = Practice, PracticeID = "0054",
+                    ProviderId = "5A54A000-0000-4000-8000-0000000000F1", LocationId = "5A54A000-0000-4000-8000-0000000000F2", Complaint = "PA54A Headache" },
+                    "SELECT nx_patient_id || nx_practice_id || practice_id || provider_id || location_id || complaint FROM nx_questionnaire_state WHERE row_id = @id",
+                    Person + Practice + "0054" + "5A54A000-0000-4000-8000-0000000000F1" + "5A54A000-0000-4000-8000-0000000000F2" + "PA54A Headache" };
+                yield return new object[] { "STATEMENT2", server, new NGWebStatement { Id = Row, PersonId = Person, NXPracticeId = Practice, PaperStatementFlag = true,
+                    StatementData = "<statement><person_id>" + Person + "</person_id><TotalAcctBal>54.00</TotalAcctBal></statement>" },
+                    "SELECT person_id || nx_practice_id || paper_statement_flag || statement_data FROM nx_statement WHERE row_id = @id",
+                    Person + Practice + "Y<statement><person_id>" + Person + "</person_id><TotalAcctBal>54.00</TotalAcctBal></statement>" };
+            }
+            // The statement payment is saved on the server; on the client the practice-management payment follows its save.
+            yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, AccountId = "5A54A000-0000-4000-8000-0000000000A2",
+                ConfirmationCode = "PA54A-CONF", PaymentMethod = "Visa", LastFourDigit = "4242", Amount = "54.10" },
+                "SELECT account_id || confirmation_code || payment_method || last_four_digit || amount FROM nx_statement_payment WHERE row_id = @id AND person_id = @person",
+                "5A54A000-0000-4000-8000-0000000000A2PA54A-CONFVisa424254.10" };
+        }
+
+        // The server takes the message a site exported, the client the one the portal sent it (portal_message rows of each
+        // direction, as the queue processors read them).
+        [Theory]
+        [MemberData(nameof(Messages))]
+        public void MessageThroughItsHandlerStoresItsObject(string type, bool server, object payload, string select, string expected)
+        {
+            OdbcDataSource dsn = new OdbcDataSource(Dsn, User, Password);
+            iQueueProcessorConfig cfg = server ? (iQueueProcessorConfig)new QueueProcessorConfigServer(dsn, "HANDLER TEST SERVER", "TEST") : new TestConfig(dsn);
+            iGaldaRelMessage msg;
+            using (var cdb = new GalraNo.NextMD.Data.ClientDatabaseConnection(dsn))
+            {
+                GaldaRelMessageBase sent = server ? (GaldaRelMessageBase)new GaldaRelExportMessage() : new GaldaRelImportMessage();
+                sent.Type = type;
+                sent.NXPracticeGUID = Practice;
+                sent.Message = Xml(payload);
+                Assert.True(sent.Save(cdb, new ServiceUserAccount()));
+                msg = server ? (iGaldaRelMessage)new GaldaRelExportMessageCollection(cdb, 10, new[] { type })[0] : new GaldaRelImportMessageCollection(cdb, 10, new[] { type })[0];
+            }
+            MessageHandlerDictionary handlers = new MessageHandlerDictionary();
+            Assert.True(handlers.LoadFromAssembly("GalraNo.GaldaRel.MessageHandlers.dll"));
+            iMessageProcessor processor = handlers[GalraNo.NextMD.UtilityFunctions.ReplaceGuidChars(PortalGuid).ToUpper() + type].CreateObject(ref cfg, ref msg, false);
+
+            Assert.True(server ? processor.ProcessMessageServer() : processor.ProcessMessageClient());
+            using (var db = Db())
+                Assert.Equal(expected, Convert.ToString(db.ExecuteSmartValue(select, new SmartParam("@id", Row), new SmartParam("@practice", Practice),
+                    new SmartParam("@person", Person)).Value));
+        }
+
+        private static string Xml(object contract)
+        {
+            using (StringWriter w = new StringWriter())
+            {
+                new XmlSerializer(contract.GetType()).Serialize(w, contract);
+                return w.ToString();
+            }
+        }
+    }
+}
