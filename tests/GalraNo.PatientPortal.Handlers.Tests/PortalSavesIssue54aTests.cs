@@ -88,6 +88,9 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 ConfirmationCode = "PA54A-CONF", PaymentMethod = "Visa", LastFourDigit = "4242", Amount = "54.10" },
                 "SELECT account_id || confirmation_code || payment_method || last_four_digit || amount FROM nx_statement_payment WHERE row_id = @id AND person_id = @person",
                 "5A54A000-0000-4000-8000-0000000000A2PA54A-CONFVisa424254.10" };
+            // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
+            yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
+                "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };
         }
 
         // The server takes the message a site exported, the client the one the portal sent it (portal_message rows of each
@@ -112,9 +115,9 @@ namespace GalraNo.PatientPortal.Handlers.Tests
             Assert.True(handlers.LoadFromAssembly("GalraNo.GaldaRel.MessageHandlers.dll"));
             iMessageProcessor processor = handlers[GalraNo.NextMD.UtilityFunctions.ReplaceGuidChars(PortalGuid).ToUpper() + type].CreateObject(ref cfg, ref msg, false);
 
-            Assert.True(server ? processor.ProcessMessageServer() : processor.ProcessMessageClient());
+            Assert.Equal(expected != null, server ? processor.ProcessMessageServer() : processor.ProcessMessageClient());
             using (var db = Db())
-                Assert.Equal(expected, Convert.ToString(db.ExecuteSmartValue(select, new SmartParam("@id", Row), new SmartParam("@practice", Practice),
+                Assert.Equal(expected ?? string.Empty, Convert.ToString(db.ExecuteSmartValue(select, new SmartParam("@id", Row), new SmartParam("@practice", Practice),
                     new SmartParam("@person", Person)).Value));
         }
 

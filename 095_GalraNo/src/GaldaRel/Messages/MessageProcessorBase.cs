@@ -451,7 +451,7 @@ namespace GalraNo.GaldaRel.Messages
 				// as a generic import message instead.
 				if (m_GalraNoObject != null)
 				{
-					m_GalraNoObject.Save(cdb, m_ServiceUserAccount);
+					RetVal = m_GalraNoObject.Save(cdb, m_ServiceUserAccount);
 				}
 				else
 				{
@@ -493,7 +493,7 @@ namespace GalraNo.GaldaRel.Messages
 				if (Logger.LevelSettings.LogTrace)
 					Logger.Trace(this.Configuration.LogTargetName,m_GalraNoObject.ToString());
 
-				m_GalraNoObject.Save(cdb, m_ServiceUserAccount);
+				RetVal = m_GalraNoObject.Save(cdb, m_ServiceUserAccount);
 			}
 			catch (Exception e)
 			{
