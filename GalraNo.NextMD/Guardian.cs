@@ -197,6 +197,34 @@ namespace GalraNo.GaldaRel.Guardian
                 default: return base.SetValue(index, ref reader);
             }
         }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_email_address WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_email_address (row_id, person_id, email_address, email_format, use_when_contacting, account_email_ind, delete_ind) " +
+                "VALUES (@Id, @person_id, @email_address, @email_format, @use_when_contacting, @account_email_ind, @delete_ind)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_email_address SET person_id = @person_id, email_address = @email_address, email_format = @email_format, " +
+                "use_when_contacting = @use_when_contacting, account_email_ind = @account_email_ind, delete_ind = @delete_ind WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            System.Collections.Generic.List<SmartParam> parms = new System.Collections.Generic.List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new SmartParam("@email_address", EmailAddress ?? string.Empty));
+            parms.Add(new SmartParam("@email_format", (int)EmailFormat));
+            parms.Add(new SmartParam("@use_when_contacting", UseWhenContacting ? "Y" : "N"));
+            parms.Add(new SmartParam("@account_email_ind", IsAccountEmail ? "Y" : "N"));
+            return parms.ToArray();
+        }
     }
 
     /// <summary>E-mail addresses: those of a person (with or without the account's own address), or a list built up by the caller.</summary>
@@ -266,8 +294,37 @@ namespace GalraNo.GaldaRel.Guardian
             {
                 case "USER_NAME": UserName = val; return true;
                 case "PERSON_ID": PersonID = val; return true;
+                case "LOCKED_IND": IsLocked = val == "Y"; return true;
+                case "LAST_LOGIN_ATTEMPT_TIMESTAMP": LastLoginAttemptTimestamp = val.Length == 0 ? (DateTime?)null : Convert.ToDateTime(ExtractField(reader, index)); return true;
                 default: return base.SetValue(index, ref reader);
             }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_account WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_account (row_id, person_id, user_name, locked_ind, last_login_attempt_timestamp, delete_ind) " +
+                "VALUES (@Id, @person_id, @user_name, @locked_ind, @last_login_attempt_timestamp, @delete_ind)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_account SET person_id = @person_id, user_name = @user_name, locked_ind = @locked_ind, " +
+                "last_login_attempt_timestamp = @last_login_attempt_timestamp, delete_ind = @delete_ind WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            System.Collections.Generic.List<SmartParam> parms = new System.Collections.Generic.List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@person_id", PersonID ?? string.Empty));
+            parms.Add(new SmartParam("@user_name", UserName ?? string.Empty));
+            parms.Add(new SmartParam("@locked_ind", IsLocked ? "Y" : "N"));
+            parms.Add(new SmartParam("@last_login_attempt_timestamp", LastLoginAttemptTimestamp.HasValue ? (object)LastLoginAttemptTimestamp.Value : DBNull.Value));
+            return parms.ToArray();
         }
     }
 

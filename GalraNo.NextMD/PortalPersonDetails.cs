@@ -75,7 +75,7 @@ namespace GalraNo.GaldaRel.Guardian
         { }
     }
 
-    /// <summary>A phone number of a portal person.</summary>
+    /// <summary>A phone number of a portal person (table nx_phone_number).</summary>
     [Serializable]
     public class NGWebPhoneNumber : NGWebObject
     {
@@ -115,6 +115,34 @@ namespace GalraNo.GaldaRel.Guardian
         public PhoneType Type { get; set; }
 
         public string Description { get; set; }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_phone_number WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_phone_number (row_id, person_id, phone_number, extension, phone_type, description, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @person_id, @phone_number, @extension, @phone_type, @description, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_phone_number SET person_id = @person_id, phone_number = @phone_number, extension = @extension, phone_type = @phone_type, " +
+                "description = @description, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new SmartParam("@phone_number", Number ?? string.Empty));
+            parms.Add(new SmartParam("@extension", Extension ?? string.Empty));
+            parms.Add(new SmartParam("@phone_type", (int)Type));
+            parms.Add(new SmartParam("@description", Description ?? string.Empty));
+            return parms.ToArray();
+        }
     }
 
     [Serializable]

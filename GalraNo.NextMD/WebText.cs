@@ -159,6 +159,30 @@ namespace GalraNo.GaldaRel.Practice
                 default: return base.SetValue(index, ref reader);
             }
         }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM practice_web_text WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO practice_web_text (row_id, nx_practice_id, text_id, text_value, delete_ind) VALUES (@Id, @nx_practice_id, @text_id, @text_value, @delete_ind)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE practice_web_text SET nx_practice_id = @nx_practice_id, text_id = @text_id, text_value = @text_value, delete_ind = @delete_ind WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@text_id", (int)TextItem));
+            parms.Add(new SmartParam("@text_value", Value ?? string.Empty));
+            return parms.ToArray();
+        }
     }
 
     /// <summary>The texts of a practice of one id.</summary>

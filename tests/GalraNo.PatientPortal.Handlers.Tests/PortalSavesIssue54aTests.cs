@@ -28,9 +28,10 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Practice = "5A54A000-0000-4000-8000-0000000000B1";
         private const string Person = "5A54A000-0000-4000-8000-0000000000C1";
 
-        private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2" };
+        private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2", "NGEMAIL", "NGPHONE", "NGSECURE",
+            "LOCKACCT2", "SYNC_WTXT" };
         private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
-            "nx_questionnaire_state", "nx_statement" };
+            "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text" };
 
         public PortalSavesIssue54aTests()
         {
@@ -88,6 +89,22 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 ConfirmationCode = "PA54A-CONF", PaymentMethod = "Visa", LastFourDigit = "4242", Amount = "54.10" },
                 "SELECT account_id || confirmation_code || payment_method || last_four_digit || amount FROM nx_statement_payment WHERE row_id = @id AND person_id = @person",
                 "5A54A000-0000-4000-8000-0000000000A2PA54A-CONFVisa424254.10" };
+            // Other objects that handlers save through the base: a person's e-mail address and phone number, a securable, the
+            // practice's text; an account on the client (its server side locks the account instead).
+            yield return new object[] { "NGEMAIL", true, new GalraNo.GaldaRel.Guardian.NGWebEmailAddress { Id = Row, PersonId = Person, EmailAddress = "pa54a@patient.example",
+                EmailFormat = GalraNo.GaldaRel.Guardian.NGWebEmailFormat.Html, UseWhenContacting = false },
+                "SELECT person_id || email_address || email_format || use_when_contacting FROM nx_email_address WHERE row_id = @id",
+                Person + "pa54a@patient.example" + (int)GalraNo.GaldaRel.Guardian.NGWebEmailFormat.Html + "N" };
+            yield return new object[] { "NGPHONE", true, new GalraNo.GaldaRel.Guardian.NGWebPhoneNumber { Id = Row, PersonId = Person, Number = "555-0154", Extension = "54",
+                Type = GalraNo.GaldaRel.Guardian.NGWebPhoneNumber.PhoneType.Mobile, Description = "PA54A cell" },
+                "SELECT person_id || phone_number || extension || phone_type || description FROM nx_phone_number WHERE row_id = @id", Person + "555-0154543PA54A cell" };
+            yield return new object[] { "NGSECURE", true, new GalraNo.GaldaRel.Guardian.NGWebSecurable { Id = Row, Name = "PA54A securable", IsGlobal = true },
+                "SELECT name || is_global FROM nx_securable WHERE row_id = @id", "PA54A securableY" };
+            yield return new object[] { "SYNC_WTXT", true, new GaldaRelPracticeWebText { Id = Row, NxPracticeId = Practice,
+                TextItem = GaldaRelPracticeWebTextItems.OnlineBillingBreakGlassNotificationEMail, Value = "PA54A break-glass text" },
+                "SELECT nx_practice_id || text_id || text_value FROM practice_web_text WHERE row_id = @id", Practice + "7400PA54A break-glass text" };
+            yield return new object[] { "LOCKACCT2", false, new GalraNo.GaldaRel.Guardian.NGWebAccount { Id = Row, PersonID = Person, UserName = "pa54a.user", IsLocked = true },
+                "SELECT person_id || user_name || locked_ind FROM nx_account WHERE row_id = @id", Person + "pa54a.userY" };
             // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
             yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
                 "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };
