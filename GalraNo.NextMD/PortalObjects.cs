@@ -147,6 +147,9 @@ namespace GalraNo.GaldaRel.Practice
             Id = rows[0].Id;
             TempPersonId = rows[0].TempPersonId;
             NxPracticeId = rows[0].NxPracticeId;
+            FirstName = rows[0].FirstName;
+            LastName = rows[0].LastName;
+            EMail = rows[0].EMail;
         }
 
         /// <summary>The person the portal holds for the patient until the practice links one.</summary>
@@ -168,8 +171,39 @@ namespace GalraNo.GaldaRel.Practice
             {
                 case "TEMP_PERSON_ID": TempPersonId = val; return true;
                 case "NX_PRACTICE_ID": NxPracticeId = val; return true;
+                case "FIRST_NAME": FirstName = val; return true;
+                case "LAST_NAME": LastName = val; return true;
+                case "EMAIL": EMail = val; return true;
                 default: return base.SetValue(index, ref reader);
             }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_enroll_request WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_enroll_request (row_id, nx_practice_id, temp_person_id, first_name, last_name, email) " +
+                "VALUES (@Id, @nx_practice_id, @temp_person_id, @first_name, @last_name, @email)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_enroll_request SET nx_practice_id = @nx_practice_id, temp_person_id = @temp_person_id, first_name = @first_name, " +
+                "last_name = @last_name, email = @email WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@temp_person_id", TempPersonId ?? string.Empty));
+            parms.Add(new SmartParam("@first_name", FirstName ?? string.Empty));
+            parms.Add(new SmartParam("@last_name", LastName ?? string.Empty));
+            parms.Add(new SmartParam("@email", EMail ?? string.Empty));
+            return parms.ToArray();
         }
 
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
@@ -263,13 +297,28 @@ namespace GalraNo.GaldaRel.Appointments
             }
         }
 
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_appointment_request WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_appointment_request (row_id, nx_practice_id, patient_id, request_text) VALUES (@Id, @nx_practice_id, @patient_id, @request_text)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_appointment_request SET nx_practice_id = @nx_practice_id, patient_id = @patient_id, request_text = @request_text WHERE row_id = @Id";
+        }
+
         /// <summary>The practice, patient and text of the request beside the base columns.</summary>
         protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
             List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
-            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId));
-            parms.Add(new SmartParam("@patient_id", PatientId));
-            parms.Add(new SmartParam("@request_text", RequestText));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@patient_id", PatientId ?? string.Empty));
+            parms.Add(new SmartParam("@request_text", RequestText ?? string.Empty));
             return parms.ToArray();
         }
 
@@ -798,6 +847,59 @@ namespace GalraNo.GaldaRel.Medications
                 default: return base.SetValue(index, ref reader);
             }
         }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_med_renewal WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_med_renewal (row_id, nx_practice_id, nx_patient_id, alt_pharmacy_id, read_when, delete_ind, create_timestamp) " +
+                "VALUES (@Id, @nx_practice_id, @nx_patient_id, @alt_pharmacy_id, @read_when, @delete_ind, @create_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_med_renewal SET nx_practice_id = @nx_practice_id, nx_patient_id = @nx_patient_id, alt_pharmacy_id = @alt_pharmacy_id, " +
+                "read_when = @read_when, delete_ind = @delete_ind WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NXPracticeGUID ?? string.Empty));
+            parms.Add(new SmartParam("@nx_patient_id", NXPatientId ?? string.Empty));
+            parms.Add(new SmartParam("@alt_pharmacy_id", AltPharmacyId ?? string.Empty));
+            parms.Add(new SmartParam("@read_when", ReadWhen.HasValue ? (object)ReadWhen.Value : DBNull.Value));
+            return parms.ToArray();
+        }
+
+        /// <summary>Saves the request and then its medications (table nx_med_renewal_item), which LoadChildren reads back.</summary>
+        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            if (!base.Save(cdb, currentUser))
+                return false;
+            try
+            {
+                foreach (MedicationRenewalItem item in Items ?? new List<MedicationRenewalItem>())
+                {
+                    SmartParam[] parms = { new SmartParam("@row_id", item.Id), new SmartParam("@renewal_id", Id), new SmartParam("@medication_name", item.MedicationName ?? string.Empty) };
+                    if (cdb.ExecuteScalar("SELECT COUNT(*) FROM nx_med_renewal_item WHERE row_id = @row_id", parms[0]) == 0)
+                        cdb.ExecuteNonQuery("INSERT INTO nx_med_renewal_item (row_id, renewal_id, medication_name) VALUES (@row_id, @renewal_id, @medication_name)", parms);
+                    else
+                        cdb.ExecuteNonQuery("UPDATE nx_med_renewal_item SET renewal_id = @renewal_id, medication_name = @medication_name WHERE row_id = @row_id", parms);
+                }
+                return true;
+            }
+            catch (Exception ex)
+            {
+                LastErrorMessage = UtilityFunctions.RecursiveExceptionMessage(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                return false;
+            }
+        }
     }
 
     /// <summary>The renewal request of an id.</summary>
@@ -846,6 +948,35 @@ namespace GalraNo.GaldaRel.Documents
         public string DocTitle { get; set; }
 
         public string DocPatientName { get; set; }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_document_action WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_document_action (row_id, emr_doc_id, nx_doc_id, nx_practice_id, person_id, readby_id, read_when, create_timestamp) " +
+                "VALUES (@Id, @emr_doc_id, @nx_doc_id, @nx_practice_id, @person_id, @readby_id, @read_when, @create_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_document_action SET emr_doc_id = @emr_doc_id, nx_doc_id = @nx_doc_id, nx_practice_id = @nx_practice_id, person_id = @person_id, " +
+                "readby_id = @readby_id, read_when = @read_when WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@emr_doc_id", EMRDocId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_doc_id", NxDocId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new SmartParam("@readby_id", ReadbyId ?? string.Empty));
+            parms.Add(new SmartParam("@read_when", ReadWhen));
+            return parms.ToArray();
+        }
 
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {

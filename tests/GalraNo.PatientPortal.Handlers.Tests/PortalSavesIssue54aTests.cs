@@ -29,9 +29,10 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Person = "5A54A000-0000-4000-8000-0000000000C1";
 
         private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2", "NGEMAIL", "NGPHONE", "NGSECURE",
-            "LOCKACCT2", "SYNC_WTXT" };
+            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST" };
         private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
-            "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text" };
+            "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text",
+            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action" };
 
         public PortalSavesIssue54aTests()
         {
@@ -56,6 +57,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                     db.ExecuteNonQuery("DELETE FROM portal_message WHERE message_type = @type", new SmartParam("@type", type));
                 foreach (string table in Tables)
                     db.ExecuteNonQuery("DELETE FROM " + table + " WHERE row_id = @id", new SmartParam("@id", Row));
+                db.ExecuteNonQuery("DELETE FROM nx_med_renewal_item WHERE renewal_id = @id", new SmartParam("@id", Row));
             }
         }
 
@@ -105,6 +107,25 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 "SELECT nx_practice_id || text_id || text_value FROM practice_web_text WHERE row_id = @id", Practice + "7400PA54A break-glass text" };
             yield return new object[] { "LOCKACCT2", false, new GalraNo.GaldaRel.Guardian.NGWebAccount { Id = Row, PersonID = Person, UserName = "pa54a.user", IsLocked = true },
                 "SELECT person_id || user_name || locked_ind FROM nx_account WHERE row_id = @id", Person + "pa54a.userY" };
+            // Patients' requests (enrolment, appointment, medication renewal with its medications) and a read of a chart document.
+            yield return new object[] { "SELF_ENRL", true, new GaldaRelPatientDrivenEnrollRequest { Id = Row, NxPracticeId = Practice, TempPersonId = "5A54A000-0000-4000-8000-0000000000D1",
+                FirstName = "Pat", LastName = "PA54A", EMail = "pa54a.request@patient.example" },
+                "SELECT nx_practice_id || temp_person_id || first_name || last_name || email FROM nx_enroll_request WHERE row_id = @id",
+                Practice + "5A54A000-0000-4000-8000-0000000000D1PatPA54Apa54a.request@patient.example" };
+            yield return new object[] { "APT_REQ", true, new GalraNo.GaldaRel.Appointments.GaldaRelAppointmentRequest { Id = Row, NxPracticeId = Practice, PatientId = Person,
+                RequestText = "PA54A: a morning visit", RequestedTimeframe = GalraNo.GaldaRel.Appointments.AppointmentTimeframes.ThisWeek },
+                "SELECT nx_practice_id || patient_id || request_text FROM nx_appointment_request WHERE row_id = @id", Practice + Person + "PA54A: a morning visit" };
+            // The renewal handler carries two codes; the framework registers it under its last, the response (MED-RNW-RE).
+            yield return new object[] { "MED-RNW-RE", false, new GalraNo.GaldaRel.Medications.MedicationRenewalTransaction { Id = Row, NXPracticeGUID = Practice, NXPatientId = Person,
+                AltPharmacyId = "5A54A000-0000-4000-8000-0000000000E2",
+                Items = { new GalraNo.GaldaRel.Medications.MedicationRenewalItem { Id = "5A54A000-0000-4000-8000-0000000000A3", MedicationName = "PA54A amoxicillin" } } },
+                "SELECT r.nx_practice_id || r.nx_patient_id || r.alt_pharmacy_id || i.medication_name FROM nx_med_renewal r JOIN nx_med_renewal_item i ON i.renewal_id = r.row_id WHERE r.row_id = @id",
+                Practice + Person + "5A54A000-0000-4000-8000-0000000000E2PA54A amoxicillin" };
+            yield return new object[] { "DOC_HIST", true, new GalraNo.GaldaRel.Documents.GaldaRelDocumentAction { Id = Row, EMRDocId = "5A54A000-0000-4000-8000-0000000000F3",
+                NxDocId = "5A54A000-0000-4000-8000-0000000000F4", NxPracticeId = Practice, PersonId = Person, ReadbyId = "5A54A000-0000-4000-8000-0000000000F5",
+                ReadWhen = new DateTime(2026, 12, 1, 9, 30, 0) },
+                "SELECT emr_doc_id || person_id || readby_id || to_char(read_when, 'YYYY-MM-DD HH24:MI') FROM nx_document_action WHERE row_id = @id",
+                "5A54A000-0000-4000-8000-0000000000F3" + Person + "5A54A000-0000-4000-8000-0000000000F52026-12-01 09:30" };
             // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
             yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
                 "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };

@@ -1,0 +1,13 @@
+-- Patients' requests and reads that the portal's message handlers (138) store through the base processor's save
+-- (issue 54): enrolment requests (SELF_ENRL) with the name and e-mail address the patient gave, which the enrolment
+-- result's denial e-mail reads back; reads of chart documents (DOC_HIST): the portal's document, the practice, who
+-- read it and when. Appointment requests (APT_REQ) and medication renewals (MED-RNW-RQ, with their medications)
+-- save into their tables of 135_portal_objects.sql and 330_patient_chart_items.sql.
+ALTER TABLE nx_enroll_request ADD COLUMN IF NOT EXISTS first_name varchar(60);
+ALTER TABLE nx_enroll_request ADD COLUMN IF NOT EXISTS last_name varchar(60);
+ALTER TABLE nx_enroll_request ADD COLUMN IF NOT EXISTS email varchar(255);
+
+ALTER TABLE nx_document_action ADD COLUMN IF NOT EXISTS nx_doc_id varchar(36);
+ALTER TABLE nx_document_action ADD COLUMN IF NOT EXISTS nx_practice_id varchar(36);
+ALTER TABLE nx_document_action ADD COLUMN IF NOT EXISTS readby_id varchar(36);
+ALTER TABLE nx_document_action ADD COLUMN IF NOT EXISTS read_when timestamp;
