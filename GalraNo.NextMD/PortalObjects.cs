@@ -366,7 +366,7 @@ namespace GalraNo.GaldaRel.Appointments
         }
     }
 
-    /// <summary>An appointment of the practice system (table nx_appointment) as it is queued to a site.</summary>
+    /// <summary>An appointment of the practice system (table nx_appointment, its row under AppointmentId) as it is queued to a site.</summary>
     [Serializable]
     public partial class EPMAppointment : QueuedMessage
     {
@@ -453,6 +453,56 @@ namespace GalraNo.GaldaRel.Appointments
         {
             hasSent = cdb.ExecuteScalar("SELECT COUNT(*) FROM appointment_export_audit WHERE appointment_id = @appointment_id AND reminder_sent_ind = 'Y'",
                 new SmartParam("@appointment_id", appointment.AppointmentId)) > 0;
+        }
+
+        /// <summary>The appointment's row is the one of its id (AppointmentId), not of the queued message.</summary>
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_appointment WHERE row_id = @appointment_id";
+        }
+
+        protected override SmartParam[] SQLExistsValues(ClientDatabaseConnection cdb)
+        {
+            return new SmartParam[] { new SmartParam("@appointment_id", AppointmentId ?? string.Empty) };
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_appointment (row_id, nx_practice_id, person_id, appt_date, description, practice_name, patient_name, provider_name, event_desc, " +
+                "message_from_practice, status, canceled, cancel_ind, cancel_reason_id, delete_ind, nx_location_id, provider_id, modify_timestamp) " +
+                "VALUES (@appointment_id, @nx_practice_id, @person_id, @appt_date, @description, @practice_name, @patient_name, @provider_name, @event_desc, " +
+                "@message_from_practice, @status, @canceled, @cancel_ind, @cancel_reason_id, @appt_delete_ind, @nx_location_id, @provider_id, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_appointment SET nx_practice_id = @nx_practice_id, person_id = @person_id, appt_date = @appt_date, description = @description, " +
+                "practice_name = @practice_name, patient_name = @patient_name, provider_name = @provider_name, event_desc = @event_desc, " +
+                "message_from_practice = @message_from_practice, status = @status, canceled = @canceled, cancel_ind = @cancel_ind, cancel_reason_id = @cancel_reason_id, " +
+                "delete_ind = @appt_delete_ind, nx_location_id = @nx_location_id, provider_id = @provider_id, modify_timestamp = @modify_timestamp WHERE row_id = @appointment_id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@appointment_id", AppointmentId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new SmartParam("@appt_date", AppointmentDate.HasValue ? (object)AppointmentDate.Value : DBNull.Value));
+            parms.Add(new SmartParam("@description", Description ?? string.Empty));
+            parms.Add(new SmartParam("@practice_name", PracticeName ?? string.Empty));
+            parms.Add(new SmartParam("@patient_name", PatientName ?? string.Empty));
+            parms.Add(new SmartParam("@provider_name", ProviderName ?? string.Empty));
+            parms.Add(new SmartParam("@event_desc", EventDesc ?? string.Empty));
+            parms.Add(new SmartParam("@message_from_practice", MessageFromPractice ?? string.Empty));
+            parms.Add(new SmartParam("@status", Status ?? string.Empty));
+            parms.Add(new SmartParam("@canceled", Canceled ? 1 : 0));
+            parms.Add(new SmartParam("@cancel_ind", Canceled ? "Y" : "N"));
+            parms.Add(new SmartParam("@cancel_reason_id", CancellationReasonId ?? string.Empty));
+            parms.Add(new SmartParam("@appt_delete_ind", IsDeleted ? "Y" : "N"));
+            parms.Add(new SmartParam("@nx_location_id", NXLocationId ?? string.Empty));
+            parms.Add(new SmartParam("@provider_id", ProviderId ?? string.Empty));
+            return parms.ToArray();
         }
 
         /// <summary>Marks the appointment's reminder as sent.</summary>

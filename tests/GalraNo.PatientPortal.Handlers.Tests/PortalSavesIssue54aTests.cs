@@ -29,10 +29,10 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Person = "5A54A000-0000-4000-8000-0000000000C1";
 
         private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2", "NGEMAIL", "NGPHONE", "NGSECURE",
-            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST" };
+            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK" };
         private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
             "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text",
-            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action" };
+            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment" };
 
         public PortalSavesIssue54aTests()
         {
@@ -126,6 +126,11 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 ReadWhen = new DateTime(2026, 12, 1, 9, 30, 0) },
                 "SELECT emr_doc_id || person_id || readby_id || to_char(read_when, 'YYYY-MM-DD HH24:MI') FROM nx_document_action WHERE row_id = @id",
                 "5A54A000-0000-4000-8000-0000000000F3" + Person + "5A54A000-0000-4000-8000-0000000000F52026-12-01 09:30" };
+            // A booked appointment: its row is the appointment's, not the queued message's.
+            yield return new object[] { "APT_BOOK", true, new GalraNo.GaldaRel.Appointments.EPMAppointment { AppointmentId = Row, NxPracticeId = Practice, PersonId = Person,
+                AppointmentDate = new DateTime(2026, 12, 20, 10, 0, 0), Description = "PA54A checkup", Status = "Booked", ProviderName = "Dr PA54A" },
+                "SELECT person_id || to_char(appt_date, 'YYYY-MM-DD HH24:MI') || description || status || provider_name || cancel_ind FROM nx_appointment WHERE row_id = @id AND nx_practice_id = @practice",
+                Person + "2026-12-20 10:00PA54A checkupBookedDr PA54AN" };
             // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
             yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
                 "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };
