@@ -277,6 +277,7 @@ namespace GalraNo.GaldaRel.Appointments
             PatientId = rows[0].PatientId;
             NxPracticeId = rows[0].NxPracticeId;
             RequestText = rows[0].RequestText;
+            ReadWhen = rows[0].ReadWhen;
         }
 
         public string PatientId { get; set; }
@@ -293,6 +294,7 @@ namespace GalraNo.GaldaRel.Appointments
                 case "PATIENT_ID": PatientId = val; return true;
                 case "NX_PRACTICE_ID": NxPracticeId = val; return true;
                 case "REQUEST_TEXT": RequestText = val; return true;
+                case "READ_WHEN": ReadWhen = val.Length == 0 ? (DateTime?)null : Convert.ToDateTime(ExtractField(reader, index)); return true;
                 default: return base.SetValue(index, ref reader);
             }
         }
@@ -304,12 +306,12 @@ namespace GalraNo.GaldaRel.Appointments
 
         protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
         {
-            return "INSERT INTO nx_appointment_request (row_id, nx_practice_id, patient_id, request_text) VALUES (@Id, @nx_practice_id, @patient_id, @request_text)";
+            return "INSERT INTO nx_appointment_request (row_id, nx_practice_id, patient_id, request_text, read_when) VALUES (@Id, @nx_practice_id, @patient_id, @request_text, @read_when)";
         }
 
         protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
         {
-            return "UPDATE nx_appointment_request SET nx_practice_id = @nx_practice_id, patient_id = @patient_id, request_text = @request_text WHERE row_id = @Id";
+            return "UPDATE nx_appointment_request SET nx_practice_id = @nx_practice_id, patient_id = @patient_id, request_text = @request_text, read_when = @read_when WHERE row_id = @Id";
         }
 
         /// <summary>The practice, patient and text of the request beside the base columns.</summary>
@@ -319,6 +321,7 @@ namespace GalraNo.GaldaRel.Appointments
             parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
             parms.Add(new SmartParam("@patient_id", PatientId ?? string.Empty));
             parms.Add(new SmartParam("@request_text", RequestText ?? string.Empty));
+            parms.Add(new SmartParam("@read_when", ReadWhen.HasValue ? (object)ReadWhen.Value : DBNull.Value));
             return parms.ToArray();
         }
 
@@ -328,7 +331,7 @@ namespace GalraNo.GaldaRel.Appointments
         }
     }
 
-    /// <summary>An answer to an appointment request (who answered and the text), sent to the site as APT_RESP.</summary>
+    /// <summary>An answer to an appointment request (who answered and the text; table nx_appointment_response), sent to the site as APT_RESP.</summary>
     [Serializable]
     public partial class GaldaRelAppointmentResponse : NGWebObject
     {
@@ -359,6 +362,46 @@ namespace GalraNo.GaldaRel.Appointments
         public string Originator { get; set; }
 
         public string Message { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "REQUEST_ID": RequestId = val; return true;
+                case "NX_PRACTICE_ID": NxPracticeId = val; return true;
+                case "ORIGINATOR": Originator = val; return true;
+                case "MESSAGE": Message = val; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_appointment_response WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_appointment_response (row_id, request_id, nx_practice_id, originator, message, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @request_id, @nx_practice_id, @originator, @message, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_appointment_response SET request_id = @request_id, nx_practice_id = @nx_practice_id, originator = @originator, message = @message, " +
+                "delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@request_id", RequestId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@originator", Originator ?? string.Empty));
+            parms.Add(new SmartParam("@message", Message ?? string.Empty));
+            return parms.ToArray();
+        }
 
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {

@@ -11,3 +11,20 @@ ALTER TABLE nx_document_action ADD COLUMN IF NOT EXISTS nx_doc_id varchar(36);
 ALTER TABLE nx_document_action ADD COLUMN IF NOT EXISTS nx_practice_id varchar(36);
 ALTER TABLE nx_document_action ADD COLUMN IF NOT EXISTS readby_id varchar(36);
 ALTER TABLE nx_document_action ADD COLUMN IF NOT EXISTS read_when timestamp;
+
+-- When the practice read an appointment request (a response marks it unread again), and the responses to requests
+-- (APT_RESP), which the response lists read by request and by who wrote them.
+ALTER TABLE nx_appointment_request ADD COLUMN IF NOT EXISTS read_when timestamp;
+
+CREATE TABLE IF NOT EXISTS nx_appointment_response (
+    row_id           varchar(36) NOT NULL PRIMARY KEY,
+    request_id       varchar(36),
+    nx_practice_id   varchar(36),
+    originator       varchar(255),
+    message          text,
+    delete_ind       char(1) DEFAULT 'N',
+    created_by       varchar(36),
+    create_timestamp timestamp,
+    modified_by      varchar(36),
+    modify_timestamp timestamp
+);

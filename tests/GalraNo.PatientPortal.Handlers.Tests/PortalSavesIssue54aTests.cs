@@ -27,12 +27,13 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Row = "5A54A000-0000-4000-8000-0000000000A1";
         private const string Practice = "5A54A000-0000-4000-8000-0000000000B1";
         private const string Person = "5A54A000-0000-4000-8000-0000000000C1";
+        private const string Request = "5A54A000-0000-4000-8000-0000000000A4";
 
         private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2", "NGEMAIL", "NGPHONE", "NGSECURE",
-            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK" };
+            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP" };
         private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
             "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text",
-            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment" };
+            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response" };
 
         public PortalSavesIssue54aTests()
         {
@@ -58,6 +59,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 foreach (string table in Tables)
                     db.ExecuteNonQuery("DELETE FROM " + table + " WHERE row_id = @id", new SmartParam("@id", Row));
                 db.ExecuteNonQuery("DELETE FROM nx_med_renewal_item WHERE renewal_id = @id", new SmartParam("@id", Row));
+                db.ExecuteNonQuery("DELETE FROM nx_appointment_request WHERE row_id = @id", new SmartParam("@id", Request));
             }
         }
 
@@ -131,6 +133,12 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 AppointmentDate = new DateTime(2026, 12, 20, 10, 0, 0), Description = "PA54A checkup", Status = "Booked", ProviderName = "Dr PA54A" },
                 "SELECT person_id || to_char(appt_date, 'YYYY-MM-DD HH24:MI') || description || status || provider_name || cancel_ind FROM nx_appointment WHERE row_id = @id AND nx_practice_id = @practice",
                 Person + "2026-12-20 10:00PA54A checkupBookedDr PA54AN" };
+            // The practice's response to a request the patient made: stored, and the request read back and marked unread again.
+            yield return new object[] { "APT_RESP", false, new GalraNo.GaldaRel.Appointments.GaldaRelAppointmentResponse { Id = Row, RequestId = Request, NxPracticeId = Practice,
+                Originator = "Dr PA54A", Message = "PA54A: Tuesday 9:00 is yours" },
+                "SELECT r.originator || r.message || COALESCE(CAST(q.read_when AS varchar), 'unread') FROM nx_appointment_response r " +
+                "JOIN nx_appointment_request q ON q.row_id = r.request_id WHERE r.row_id = @id", "Dr PA54APA54A: Tuesday 9:00 is yoursunread",
+                "INSERT INTO nx_appointment_request (row_id, nx_practice_id, patient_id, request_text, read_when) VALUES (@request, @practice, @person, 'PA54A: a morning visit', @now)" };
             // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
             yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
                 "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };
@@ -140,8 +148,12 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         // direction, as the queue processors read them).
         [Theory]
         [MemberData(nameof(Messages))]
-        public void MessageThroughItsHandlerStoresItsObject(string type, bool server, object payload, string select, string expected)
+        public void MessageThroughItsHandlerStoresItsObject(string type, bool server, object payload, string select, string expected, string prior = null)
         {
+            if (prior != null)
+                using (var db = Db())
+                    db.ExecuteNonQuery(prior, new SmartParam("@request", Request), new SmartParam("@practice", Practice), new SmartParam("@person", Person),
+                        new SmartParam("@now", DateTime.Now));
             OdbcDataSource dsn = new OdbcDataSource(Dsn, User, Password);
             iQueueProcessorConfig cfg = server ? (iQueueProcessorConfig)new QueueProcessorConfigServer(dsn, "HANDLER TEST SERVER", "TEST") : new TestConfig(dsn);
             iGaldaRelMessage msg;
