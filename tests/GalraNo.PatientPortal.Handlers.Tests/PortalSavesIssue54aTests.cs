@@ -30,10 +30,10 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Request = "5A54A000-0000-4000-8000-0000000000A4";
 
         private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2", "NGEMAIL", "NGPHONE", "NGSECURE",
-            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP" };
+            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP", "TPL_IMG_UP" };
         private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
             "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text",
-            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response" };
+            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response", "template_images" };
 
         public PortalSavesIssue54aTests()
         {
@@ -139,6 +139,11 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 "SELECT r.originator || r.message || COALESCE(CAST(q.read_when AS varchar), 'unread') FROM nx_appointment_response r " +
                 "JOIN nx_appointment_request q ON q.row_id = r.request_id WHERE r.row_id = @id", "Dr PA54APA54A: Tuesday 9:00 is yoursunread",
                 "INSERT INTO nx_appointment_request (row_id, nx_practice_id, patient_id, request_text, read_when) VALUES (@request, @practice, @person, 'PA54A: a morning visit', @now)" };
+            // A template's image the site uploads.
+            yield return new object[] { "TPL_IMG_UP", true, new GalraNo.GaldaRel.Templates.GaldaRelTemplateImage { Id = Row, Name = "pa54a-logo.png",
+                TemplateSetId = "5A54A000-0000-4000-8000-0000000000E3", ImageData = new byte[] { 0x89, 0x50, 0x4E, 0x47, 0x54 } },
+                "SELECT name || template_set_id || encode(image_data, 'hex') FROM template_images WHERE row_id = @id",
+                "pa54a-logo.png5A54A000-0000-4000-8000-0000000000E389504e4754" };
             // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
             yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
                 "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };
