@@ -30,10 +30,10 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Request = "5A54A000-0000-4000-8000-0000000000A4";
 
         private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2", "NGEMAIL", "NGPHONE", "NGSECURE",
-            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP", "TPL_IMG_UP" };
+            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP", "TPL_IMG_UP", "ROUTNODE" };
         private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
             "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text",
-            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response", "template_images" };
+            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response", "template_images", "nx_routing_rule" };
 
         public PortalSavesIssue54aTests()
         {
@@ -144,6 +144,12 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 TemplateSetId = "5A54A000-0000-4000-8000-0000000000E3", ImageData = new byte[] { 0x89, 0x50, 0x4E, 0x47, 0x54 } },
                 "SELECT name || template_set_id || encode(image_data, 'hex') FROM template_images WHERE row_id = @id",
                 "pa54a-logo.png5A54A000-0000-4000-8000-0000000000E389504e4754" };
+            // A node of the practice's routing tree.
+            yield return new object[] { "ROUTNODE", true, new GalraNo.GaldaRel.Communications.GaldaRelRoutingTreeNode { Id = Row, Name = "PA54A front desk", NxPracticeId = Practice,
+                NodeType = GaldaRelRoutingNodeTypes.UserRoute, MessageCategory = MessageCategories.Appointment,
+                NodeObjectId = "5A54A000-0000-4000-8000-0000000000F6", InstructionText = "PA54A call first", NoReply = true },
+                "SELECT name || node_type || message_category || node_object_id || instruction_text || no_reply FROM nx_routing_rule WHERE row_id = @id AND nx_practice_id = @practice",
+                "PA54A front desk" + (int)GaldaRelRoutingNodeTypes.UserRoute + "15A54A000-0000-4000-8000-0000000000F6PA54A call first1" };
             // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
             yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
                 "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };
