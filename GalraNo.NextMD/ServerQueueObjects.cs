@@ -346,7 +346,7 @@ namespace GalraNo.GaldaRel.Documents
 {
     /// <summary>
     /// A patient's document pushed to the practice (message COMM, filed to the chart by the site's handler):
-    /// the document's file id and the patient it belongs to.
+    /// the document's file id and the patient it belongs to (table nx_document_push, where the portal keeps it).
     /// </summary>
     [Serializable]
     public class GaldaRelDocumentPush : NGWebObject
@@ -387,6 +387,41 @@ namespace GalraNo.GaldaRel.Documents
         public DateTime? SentWhen { get; set; }
 
         public DateTime? ReceivedWhen { get; set; }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_document_push WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_document_push (row_id, file_id, person_id, nx_practice_id, subject, body, first_name, last_name, sent_when, received_when, " +
+                "delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @file_id, @person_id, @nx_practice_id, @subject, @body, @first_name, @last_name, @sent_when, @received_when, " +
+                "@delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_document_push SET file_id = @file_id, person_id = @person_id, nx_practice_id = @nx_practice_id, subject = @subject, body = @body, " +
+                "first_name = @first_name, last_name = @last_name, sent_when = @sent_when, received_when = @received_when, delete_ind = @delete_ind, " +
+                "modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            System.Collections.Generic.List<SmartParam> parms = new System.Collections.Generic.List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@file_id", FileId ?? string.Empty));
+            parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@subject", Subject ?? string.Empty));
+            parms.Add(new SmartParam("@body", Body ?? string.Empty));
+            parms.Add(new SmartParam("@first_name", FirstName ?? string.Empty));
+            parms.Add(new SmartParam("@last_name", LastName ?? string.Empty));
+            parms.Add(new SmartParam("@sent_when", SentWhen.HasValue ? (object)SentWhen.Value : DBNull.Value));
+            parms.Add(new SmartParam("@received_when", ReceivedWhen.HasValue ? (object)ReceivedWhen.Value : DBNull.Value));
+            return parms.ToArray();
+        }
 
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {

@@ -28,3 +28,22 @@ CREATE TABLE IF NOT EXISTS nx_appointment_response (
     modified_by      varchar(36),
     modify_timestamp timestamp
 );
+
+-- Documents pushed to a patient's practice (DOC_PUSH) as the portal receives them.
+CREATE TABLE IF NOT EXISTS nx_document_push (
+    row_id           varchar(36) NOT NULL PRIMARY KEY,
+    file_id          varchar(36),
+    person_id        varchar(36),
+    nx_practice_id   varchar(36),
+    subject          varchar(255),
+    body             text,
+    first_name       varchar(60),
+    last_name        varchar(60),
+    sent_when        timestamp,
+    received_when    timestamp,
+    delete_ind       char(1) DEFAULT 'N',
+    created_by       varchar(36),
+    create_timestamp timestamp,
+    modified_by      varchar(36),
+    modify_timestamp timestamp
+);

@@ -30,10 +30,10 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Request = "5A54A000-0000-4000-8000-0000000000A4";
 
         private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2", "NGEMAIL", "NGPHONE", "NGSECURE",
-            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP", "TPL_IMG_UP", "ROUTNODE" };
+            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP", "TPL_IMG_UP", "ROUTNODE", "DOC_PUSH" };
         private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
             "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text",
-            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response", "template_images", "nx_routing_rule" };
+            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response", "template_images", "nx_routing_rule", "nx_document_push" };
 
         public PortalSavesIssue54aTests()
         {
@@ -150,6 +150,11 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 NodeObjectId = "5A54A000-0000-4000-8000-0000000000F6", InstructionText = "PA54A call first", NoReply = true },
                 "SELECT name || node_type || message_category || node_object_id || instruction_text || no_reply FROM nx_routing_rule WHERE row_id = @id AND nx_practice_id = @practice",
                 "PA54A front desk" + (int)GaldaRelRoutingNodeTypes.UserRoute + "15A54A000-0000-4000-8000-0000000000F6PA54A call first1" };
+            // A document pushed to the patient's practice.
+            yield return new object[] { "DOC_PUSH", true, new GalraNo.GaldaRel.Documents.GaldaRelDocumentPush(Row, "5A54A000-0000-4000-8000-0000000000F7", Person, Practice,
+                "PA54A lab letter", "Your results are in.", "Pat", "PA54A"),
+                "SELECT file_id || person_id || subject || body || last_name FROM nx_document_push WHERE row_id = @id AND nx_practice_id = @practice",
+                "5A54A000-0000-4000-8000-0000000000F7" + Person + "PA54A lab letterYour results are in.PA54A" };
             // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
             yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
                 "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };
