@@ -410,7 +410,7 @@ namespace GalraNo.GaldaRel.Documents
 
         protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
-            System.Collections.Generic.List<SmartParam> parms = new System.Collections.Generic.List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
             parms.Add(new SmartParam("@file_id", FileId ?? string.Empty));
             parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
             parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
