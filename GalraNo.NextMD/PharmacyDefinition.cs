@@ -19,5 +19,29 @@ namespace GalraNo.GaldaRel.Practice
         public string NXEnterpiseID { get; set; }
 
         public string NXPracticeID { get; set; }
+
+        protected override string SQLExistsStatement(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM pharmacy_definition WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO pharmacy_definition (row_id, name, nx_practice_id, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @nx_practice_id, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(GalraNo.NextMD.Data.ClientDatabaseConnection cdb)
+        {
+            return "UPDATE pharmacy_definition SET name = @Name, nx_practice_id = @nx_practice_id, delete_ind = @delete_ind, modified_by = @modified_by, " +
+                "modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override GalraNo.Data.SmartParam[] SQLCommonInsertUpdateValues(GalraNo.NextMD.Data.ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            System.Collections.Generic.List<GalraNo.Data.SmartParam> parms = new System.Collections.Generic.List<GalraNo.Data.SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new GalraNo.Data.SmartParam("@nx_practice_id", NXPracticeID ?? string.Empty));
+            return parms.ToArray();
+        }
     }
 }

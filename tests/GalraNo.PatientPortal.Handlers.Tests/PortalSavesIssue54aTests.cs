@@ -30,10 +30,11 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Request = "5A54A000-0000-4000-8000-0000000000A4";
 
         private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2", "NGEMAIL", "NGPHONE", "NGSECURE",
-            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP", "TPL_IMG_UP", "ROUTNODE", "DOC_PUSH" };
+            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP", "TPL_IMG_UP", "ROUTNODE", "DOC_PUSH", "MED-UPLD", "PHAR-UPLD", "MEDASSIGN" };
         private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
             "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text",
-            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response", "template_images", "nx_routing_rule", "nx_document_push" };
+            "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response", "template_images", "nx_routing_rule", "nx_document_push", "medication_definition",
+            "pharmacy_definition", "portal_patient_medication" };
 
         public PortalSavesIssue54aTests()
         {
@@ -155,6 +156,15 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 "PA54A lab letter", "Your results are in.", "Pat", "PA54A"),
                 "SELECT file_id || person_id || subject || body || last_name FROM nx_document_push WHERE row_id = @id AND nx_practice_id = @practice",
                 "5A54A000-0000-4000-8000-0000000000F7" + Person + "PA54A lab letterYour results are in.PA54A" };
+            // The medication and pharmacy lists and a medication assigned to a patient.
+            yield return new object[] { "MED-UPLD", true, new GalraNo.GaldaRel.Medications.MedicationDefinition { Id = Row, Name = "PA54A amoxicillin 500 mg" },
+                "SELECT name FROM medication_definition WHERE row_id = @id", "PA54A amoxicillin 500 mg" };
+            yield return new object[] { "PHAR-UPLD", true, new PharmacyDefinition { Id = Row, Name = "PA54A Corner Pharmacy", NXPracticeID = Practice },
+                "SELECT name || nx_practice_id FROM pharmacy_definition WHERE row_id = @id", "PA54A Corner Pharmacy" + Practice };
+            yield return new object[] { "MEDASSIGN", true, new GalraNo.GaldaRel.Medications.PatientMedication { Id = Row, Name = "PA54A amoxicillin", NXPatientID = Person,
+                NXPracticeID = Practice, MedicationId = "5A54A000-0000-4000-8000-0000000000A5", Sig = "1 tab twice a day", StartDate = new DateTime(2026, 12, 1) },
+                "SELECT name || nx_patient_id || medication_id || sig || to_char(start_date, 'YYYY-MM-DD') FROM portal_patient_medication WHERE row_id = @id AND nx_practice_id = @practice",
+                "PA54A amoxicillin" + Person + "5A54A000-0000-4000-8000-0000000000A51 tab twice a day2026-12-01" };
             // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
             yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
                 "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };
