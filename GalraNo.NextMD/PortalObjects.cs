@@ -1077,7 +1077,7 @@ namespace GalraNo.GaldaRel.Documents
         }
     }
 
-    /// <summary>The file of a document: its name, type and when it was uploaded.</summary>
+    /// <summary>The file of a document: its name, type and when it was uploaded (table nx_document_file).</summary>
     [Serializable]
     public class GaldaRelDocumentFile : NGWebObject
     {
@@ -1107,9 +1107,58 @@ namespace GalraNo.GaldaRel.Documents
         public string ExternalId { get; set; }
 
         public string ProviderGuid { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            object val = ExtractField(reader, index);
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "DOC_GUID": DocGuid = Convert.ToString(val); return true;
+                case "EXTERNAL_ID": ExternalId = Convert.ToString(val); return true;
+                case "FILE_TYPE": FileType = (DocumentTypes)Convert.ToInt32(val ?? 0); return true;
+                case "FILE_SIZE": FileSize = Convert.ToInt64(val ?? 0); return true;
+                case "FILE_DATA": FileData = val as byte[]; return true;
+                case "DATE_UPLOADED": if (val != null) DateUploaded = Convert.ToDateTime(val); return true;
+                case "PROVIDER_GUID": ProviderGuid = Convert.ToString(val); return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_document_file WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_document_file (row_id, name, doc_guid, external_id, file_type, file_size, file_data, date_uploaded, provider_guid, " +
+                "delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @doc_guid, @external_id, @file_type, @file_size, @file_data, @date_uploaded, @provider_guid, " +
+                "@delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_document_file SET name = @Name, doc_guid = @doc_guid, external_id = @external_id, file_type = @file_type, file_size = @file_size, " +
+                "file_data = @file_data, date_uploaded = @date_uploaded, provider_guid = @provider_guid, delete_ind = @delete_ind, modified_by = @modified_by, " +
+                "modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@doc_guid", DocGuid ?? string.Empty));
+            parms.Add(new SmartParam("@external_id", ExternalId ?? string.Empty));
+            parms.Add(new SmartParam("@file_type", (int)FileType));
+            parms.Add(new SmartParam("@file_size", FileSize));
+            parms.Add(new SmartParam("@file_data", FileData == null ? (object)DBNull.Value : FileData));
+            parms.Add(new SmartParam("@date_uploaded", DateUploaded));
+            parms.Add(new SmartParam("@provider_guid", ProviderGuid ?? string.Empty));
+            return parms.ToArray();
+        }
     }
 
-    /// <summary>A document of a patient at a practice.</summary>
+    /// <summary>A document of a patient at a practice (table nx_patient_document, its file by doc_guid).</summary>
     [Serializable]
     public class GaldaRelPatientDocument : NGWebObject
     {
@@ -1143,6 +1192,50 @@ namespace GalraNo.GaldaRel.Documents
 
         public string Comments { get; set; }
 
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            object val = ExtractField(reader, index);
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "DOC_GUID": DocGuid = Convert.ToString(val); return true;
+                case "NX_PATIENT_ID": NXPatientID = Convert.ToString(val); return true;
+                case "NX_PRACTICE_ID": NXPracticeId = Convert.ToString(val); return true;
+                case "DATE_UPLOADED": if (val != null) DateUploaded = Convert.ToDateTime(val); return true;
+                case "COMMENTS": Comments = Convert.ToString(val); return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_patient_document WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_patient_document (row_id, name, doc_guid, nx_patient_id, nx_practice_id, date_uploaded, comments, " +
+                "delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @doc_guid, @nx_patient_id, @nx_practice_id, @date_uploaded, @comments, " +
+                "@delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_patient_document SET name = @Name, doc_guid = @doc_guid, nx_patient_id = @nx_patient_id, nx_practice_id = @nx_practice_id, " +
+                "date_uploaded = @date_uploaded, comments = @comments, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@doc_guid", DocGuid ?? string.Empty));
+            parms.Add(new SmartParam("@nx_patient_id", NXPatientID ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NXPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@date_uploaded", DateUploaded));
+            parms.Add(new SmartParam("@comments", Comments ?? string.Empty));
+            return parms.ToArray();
+        }
+
         /// <summary>The document type of a file extension (any case, with or without the dot); TXT where none matches.</summary>
         public static DocumentTypes ResolveFileType(string extension)
         {
@@ -1167,5 +1260,20 @@ namespace GalraNo.GaldaRel.Documents
         public GaldaRelDocumentFile Document { get; set; }
 
         public GaldaRelPatientDocument PatientDocument { get; set; }
+
+        /// <summary>Saves the file (table nx_document_file) and then the patient's link to it (nx_patient_document); the first failure is the answer.</summary>
+        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            LastErrorMessage = string.Empty;
+            foreach (NGWebObject part in new NGWebObject[] { Document, PatientDocument })
+            {
+                if (part != null && !part.Save(cdb, currentUser))
+                {
+                    LastErrorMessage = part.LastErrorMessage;
+                    return false;
+                }
+            }
+            return true;
+        }
     }
 }

@@ -47,3 +47,26 @@ CREATE TABLE IF NOT EXISTS nx_document_push (
     modified_by      varchar(36),
     modify_timestamp timestamp
 );
+
+-- Documents uploaded for patients (PATIENTDOC, PATDOCV2, PATDOCNC; the file recall reads them back): the file and the
+-- patient's link to it (db/301 made both tables with their keys only).
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS name varchar(255);
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS file_type integer;
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS file_size bigint;
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS file_data bytea;
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS date_uploaded timestamp;
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS provider_guid varchar(36);
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS delete_ind char(1) DEFAULT 'N';
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS created_by varchar(36);
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS create_timestamp timestamp;
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS modified_by varchar(36);
+ALTER TABLE nx_document_file ADD COLUMN IF NOT EXISTS modify_timestamp timestamp;
+
+ALTER TABLE nx_patient_document ADD COLUMN IF NOT EXISTS name varchar(255);
+ALTER TABLE nx_patient_document ADD COLUMN IF NOT EXISTS date_uploaded timestamp;
+ALTER TABLE nx_patient_document ADD COLUMN IF NOT EXISTS comments text;
+ALTER TABLE nx_patient_document ADD COLUMN IF NOT EXISTS delete_ind char(1) DEFAULT 'N';
+ALTER TABLE nx_patient_document ADD COLUMN IF NOT EXISTS created_by varchar(36);
+ALTER TABLE nx_patient_document ADD COLUMN IF NOT EXISTS create_timestamp timestamp;
+ALTER TABLE nx_patient_document ADD COLUMN IF NOT EXISTS modified_by varchar(36);
+ALTER TABLE nx_patient_document ADD COLUMN IF NOT EXISTS modify_timestamp timestamp;

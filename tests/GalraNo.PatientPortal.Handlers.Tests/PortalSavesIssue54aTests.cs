@@ -28,13 +28,14 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Practice = "5A54A000-0000-4000-8000-0000000000B1";
         private const string Person = "5A54A000-0000-4000-8000-0000000000C1";
         private const string Request = "5A54A000-0000-4000-8000-0000000000A4";
+        private const string DocFile = "5A54A000-0000-4000-8000-0000000000B2";
 
         private static readonly string[] Types = { "SLFENR_RES", "RSETPWD2", "PAYMENT", "PRP_CFG", "SEND_IMH", "STATEMENT2", "NGEMAIL", "NGPHONE", "NGSECURE",
-            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP", "TPL_IMG_UP", "ROUTNODE", "DOC_PUSH", "MED-UPLD", "PHAR-UPLD", "MEDASSIGN" };
+            "LOCKACCT2", "SYNC_WTXT", "SELF_ENRL", "APT_REQ", "MED-RNW-RE", "DOC_HIST", "APT_BOOK", "APT_RESP", "TPL_IMG_UP", "ROUTNODE", "DOC_PUSH", "MED-UPLD", "PHAR-UPLD", "MEDASSIGN", "PATDOCV2" };
         private static readonly string[] Tables = { "nx_enrollment_result", "nx_password_reset", "nx_statement_payment", "ngweb_payment_provider_config",
             "nx_questionnaire_state", "nx_statement", "nx_email_address", "nx_phone_number", "nx_securable", "nx_account", "practice_web_text",
             "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response", "template_images", "nx_routing_rule", "nx_document_push", "medication_definition",
-            "pharmacy_definition", "portal_patient_medication" };
+            "pharmacy_definition", "portal_patient_medication", "nx_patient_document" };
 
         public PortalSavesIssue54aTests()
         {
@@ -61,6 +62,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                     db.ExecuteNonQuery("DELETE FROM " + table + " WHERE row_id = @id", new SmartParam("@id", Row));
                 db.ExecuteNonQuery("DELETE FROM nx_med_renewal_item WHERE renewal_id = @id", new SmartParam("@id", Row));
                 db.ExecuteNonQuery("DELETE FROM nx_appointment_request WHERE row_id = @id", new SmartParam("@id", Request));
+                db.ExecuteNonQuery("DELETE FROM nx_document_file WHERE row_id = @id", new SmartParam("@id", DocFile));
             }
         }
 
@@ -165,6 +167,14 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 NXPracticeID = Practice, MedicationId = "5A54A000-0000-4000-8000-0000000000A5", Sig = "1 tab twice a day", StartDate = new DateTime(2026, 12, 1) },
                 "SELECT name || nx_patient_id || medication_id || sig || to_char(start_date, 'YYYY-MM-DD') FROM portal_patient_medication WHERE row_id = @id AND nx_practice_id = @practice",
                 "PA54A amoxicillin" + Person + "5A54A000-0000-4000-8000-0000000000A51 tab twice a day2026-12-01" };
+            // A document uploaded for a patient: its file and the patient's link to it.
+            yield return new object[] { "PATDOCV2", false, new GalraNo.GaldaRel.Documents.GaldaRelPatientDocumentTransaction { Id = Row,
+                Document = new GalraNo.GaldaRel.Documents.GaldaRelDocumentFile { Id = DocFile, DocGuid = DocFile, Name = "PA54A x-ray.pdf", FileType = GalraNo.GaldaRel.Documents.DocumentTypes.Pdf,
+                    FileData = new byte[] { 0x25, 0x50, 0x44, 0x46 }, FileSize = 4, ExternalId = "5A54A000-0000-4000-8000-0000000000B3" },
+                PatientDocument = new GalraNo.GaldaRel.Documents.GaldaRelPatientDocument { Id = Row, DocGuid = DocFile, NXPatientID = Person, NXPracticeId = Practice, Comments = "PA54A knee" } },
+                "SELECT f.name || f.file_type || encode(f.file_data, 'hex') || f.external_id || p.nx_patient_id || p.comments FROM nx_patient_document p " +
+                "JOIN nx_document_file f ON f.row_id = p.doc_guid WHERE p.row_id = @id AND p.nx_practice_id = @practice",
+                "PA54A x-ray.pdf" + (int)GalraNo.GaldaRel.Documents.DocumentTypes.Pdf + "255044465A54A000-0000-4000-8000-0000000000B3" + Person + "PA54A knee" };
             // A save that fails (a whole card number where its last four digits go) is the handler's answer: it stores nothing.
             yield return new object[] { "PAYMENT", true, new NGWebStatementPayment { Id = Row, NxPracticeId = Practice, PersonId = Person, LastFourDigit = "4242424242424242", Amount = "54.10" },
                 "SELECT amount FROM nx_statement_payment WHERE row_id = @id", null };
