@@ -6,7 +6,6 @@ using GalraNo.Core;
 using GalraNo.Data;
 using GalraNo.GaldaRel.Contracts;
 using GalraNo.GaldaRel.Data;
-using GalraNo.GaldaRel.Engines;
 using GalraNo.GaldaRel.InstantMedicalHistory;
 using GalraNo.GaldaRel.Messages;
 using GalraNo.GaldaRel.Practice;
