@@ -147,6 +147,9 @@ namespace GalraNo.GaldaRel.Practice
             Id = rows[0].Id;
             TempPersonId = rows[0].TempPersonId;
             NxPracticeId = rows[0].NxPracticeId;
+            FirstName = rows[0].FirstName;
+            LastName = rows[0].LastName;
+            EMail = rows[0].EMail;
         }
 
         /// <summary>The person the portal holds for the patient until the practice links one.</summary>
@@ -168,8 +171,39 @@ namespace GalraNo.GaldaRel.Practice
             {
                 case "TEMP_PERSON_ID": TempPersonId = val; return true;
                 case "NX_PRACTICE_ID": NxPracticeId = val; return true;
+                case "FIRST_NAME": FirstName = val; return true;
+                case "LAST_NAME": LastName = val; return true;
+                case "EMAIL": EMail = val; return true;
                 default: return base.SetValue(index, ref reader);
             }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_enroll_request WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_enroll_request (row_id, nx_practice_id, temp_person_id, first_name, last_name, email) " +
+                "VALUES (@Id, @nx_practice_id, @temp_person_id, @first_name, @last_name, @email)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_enroll_request SET nx_practice_id = @nx_practice_id, temp_person_id = @temp_person_id, first_name = @first_name, " +
+                "last_name = @last_name, email = @email WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@temp_person_id", TempPersonId ?? string.Empty));
+            parms.Add(new SmartParam("@first_name", FirstName ?? string.Empty));
+            parms.Add(new SmartParam("@last_name", LastName ?? string.Empty));
+            parms.Add(new SmartParam("@email", EMail ?? string.Empty));
+            return parms.ToArray();
         }
 
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
@@ -243,6 +277,7 @@ namespace GalraNo.GaldaRel.Appointments
             PatientId = rows[0].PatientId;
             NxPracticeId = rows[0].NxPracticeId;
             RequestText = rows[0].RequestText;
+            ReadWhen = rows[0].ReadWhen;
         }
 
         public string PatientId { get; set; }
@@ -259,17 +294,34 @@ namespace GalraNo.GaldaRel.Appointments
                 case "PATIENT_ID": PatientId = val; return true;
                 case "NX_PRACTICE_ID": NxPracticeId = val; return true;
                 case "REQUEST_TEXT": RequestText = val; return true;
+                case "READ_WHEN": ReadWhen = val.Length == 0 ? (DateTime?)null : Convert.ToDateTime(ExtractField(reader, index)); return true;
                 default: return base.SetValue(index, ref reader);
             }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_appointment_request WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_appointment_request (row_id, nx_practice_id, patient_id, request_text, read_when) VALUES (@Id, @nx_practice_id, @patient_id, @request_text, @read_when)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_appointment_request SET nx_practice_id = @nx_practice_id, patient_id = @patient_id, request_text = @request_text, read_when = @read_when WHERE row_id = @Id";
         }
 
         /// <summary>The practice, patient and text of the request beside the base columns.</summary>
         protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
             List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
-            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId));
-            parms.Add(new SmartParam("@patient_id", PatientId));
-            parms.Add(new SmartParam("@request_text", RequestText));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@patient_id", PatientId ?? string.Empty));
+            parms.Add(new SmartParam("@request_text", RequestText ?? string.Empty));
+            parms.Add(new SmartParam("@read_when", ReadWhen.HasValue ? (object)ReadWhen.Value : DBNull.Value));
             return parms.ToArray();
         }
 
@@ -279,7 +331,7 @@ namespace GalraNo.GaldaRel.Appointments
         }
     }
 
-    /// <summary>An answer to an appointment request (who answered and the text), sent to the site as APT_RESP.</summary>
+    /// <summary>An answer to an appointment request (who answered and the text; table nx_appointment_response), sent to the site as APT_RESP.</summary>
     [Serializable]
     public partial class GaldaRelAppointmentResponse : NGWebObject
     {
@@ -311,13 +363,53 @@ namespace GalraNo.GaldaRel.Appointments
 
         public string Message { get; set; }
 
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            string val = Convert.ToString(ExtractField(reader, index));
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "REQUEST_ID": RequestId = val; return true;
+                case "NX_PRACTICE_ID": NxPracticeId = val; return true;
+                case "ORIGINATOR": Originator = val; return true;
+                case "MESSAGE": Message = val; return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_appointment_response WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_appointment_response (row_id, request_id, nx_practice_id, originator, message, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @request_id, @nx_practice_id, @originator, @message, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_appointment_response SET request_id = @request_id, nx_practice_id = @nx_practice_id, originator = @originator, message = @message, " +
+                "delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@request_id", RequestId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@originator", Originator ?? string.Empty));
+            parms.Add(new SmartParam("@message", Message ?? string.Empty));
+            return parms.ToArray();
+        }
+
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
             return PortalExport.Export(cdb, this, "APT_RESP", NxPracticeId, currentUser);
         }
     }
 
-    /// <summary>An appointment of the practice system (table nx_appointment) as it is queued to a site.</summary>
+    /// <summary>An appointment of the practice system (table nx_appointment, its row under AppointmentId) as it is queued to a site.</summary>
     [Serializable]
     public partial class EPMAppointment : QueuedMessage
     {
@@ -404,6 +496,56 @@ namespace GalraNo.GaldaRel.Appointments
         {
             hasSent = cdb.ExecuteScalar("SELECT COUNT(*) FROM appointment_export_audit WHERE appointment_id = @appointment_id AND reminder_sent_ind = 'Y'",
                 new SmartParam("@appointment_id", appointment.AppointmentId)) > 0;
+        }
+
+        /// <summary>The appointment's row is the one of its id (AppointmentId), not of the queued message.</summary>
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_appointment WHERE row_id = @appointment_id";
+        }
+
+        protected override SmartParam[] SQLExistsValues(ClientDatabaseConnection cdb)
+        {
+            return new SmartParam[] { new SmartParam("@appointment_id", AppointmentId ?? string.Empty) };
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_appointment (row_id, nx_practice_id, person_id, appt_date, description, practice_name, patient_name, provider_name, event_desc, " +
+                "message_from_practice, status, canceled, cancel_ind, cancel_reason_id, delete_ind, nx_location_id, provider_id, modify_timestamp) " +
+                "VALUES (@appointment_id, @nx_practice_id, @person_id, @appt_date, @description, @practice_name, @patient_name, @provider_name, @event_desc, " +
+                "@message_from_practice, @status, @canceled, @cancel_ind, @cancel_reason_id, @appt_delete_ind, @nx_location_id, @provider_id, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_appointment SET nx_practice_id = @nx_practice_id, person_id = @person_id, appt_date = @appt_date, description = @description, " +
+                "practice_name = @practice_name, patient_name = @patient_name, provider_name = @provider_name, event_desc = @event_desc, " +
+                "message_from_practice = @message_from_practice, status = @status, canceled = @canceled, cancel_ind = @cancel_ind, cancel_reason_id = @cancel_reason_id, " +
+                "delete_ind = @appt_delete_ind, nx_location_id = @nx_location_id, provider_id = @provider_id, modify_timestamp = @modify_timestamp WHERE row_id = @appointment_id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@appointment_id", AppointmentId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new SmartParam("@appt_date", AppointmentDate.HasValue ? (object)AppointmentDate.Value : DBNull.Value));
+            parms.Add(new SmartParam("@description", Description ?? string.Empty));
+            parms.Add(new SmartParam("@practice_name", PracticeName ?? string.Empty));
+            parms.Add(new SmartParam("@patient_name", PatientName ?? string.Empty));
+            parms.Add(new SmartParam("@provider_name", ProviderName ?? string.Empty));
+            parms.Add(new SmartParam("@event_desc", EventDesc ?? string.Empty));
+            parms.Add(new SmartParam("@message_from_practice", MessageFromPractice ?? string.Empty));
+            parms.Add(new SmartParam("@status", Status ?? string.Empty));
+            parms.Add(new SmartParam("@canceled", Canceled ? 1 : 0));
+            parms.Add(new SmartParam("@cancel_ind", Canceled ? "Y" : "N"));
+            parms.Add(new SmartParam("@cancel_reason_id", CancellationReasonId ?? string.Empty));
+            parms.Add(new SmartParam("@appt_delete_ind", IsDeleted ? "Y" : "N"));
+            parms.Add(new SmartParam("@nx_location_id", NXLocationId ?? string.Empty));
+            parms.Add(new SmartParam("@provider_id", ProviderId ?? string.Empty));
+            return parms.ToArray();
         }
 
         /// <summary>Marks the appointment's reminder as sent.</summary>
@@ -798,6 +940,59 @@ namespace GalraNo.GaldaRel.Medications
                 default: return base.SetValue(index, ref reader);
             }
         }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_med_renewal WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_med_renewal (row_id, nx_practice_id, nx_patient_id, alt_pharmacy_id, read_when, delete_ind, create_timestamp) " +
+                "VALUES (@Id, @nx_practice_id, @nx_patient_id, @alt_pharmacy_id, @read_when, @delete_ind, @create_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_med_renewal SET nx_practice_id = @nx_practice_id, nx_patient_id = @nx_patient_id, alt_pharmacy_id = @alt_pharmacy_id, " +
+                "read_when = @read_when, delete_ind = @delete_ind WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@nx_practice_id", NXPracticeGUID ?? string.Empty));
+            parms.Add(new SmartParam("@nx_patient_id", NXPatientId ?? string.Empty));
+            parms.Add(new SmartParam("@alt_pharmacy_id", AltPharmacyId ?? string.Empty));
+            parms.Add(new SmartParam("@read_when", ReadWhen.HasValue ? (object)ReadWhen.Value : DBNull.Value));
+            return parms.ToArray();
+        }
+
+        /// <summary>Saves the request and then its medications (table nx_med_renewal_item), which LoadChildren reads back.</summary>
+        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            if (!base.Save(cdb, currentUser))
+                return false;
+            try
+            {
+                foreach (MedicationRenewalItem item in Items ?? new List<MedicationRenewalItem>())
+                {
+                    SmartParam[] parms = { new SmartParam("@row_id", item.Id), new SmartParam("@renewal_id", Id), new SmartParam("@medication_name", item.MedicationName ?? string.Empty) };
+                    if (cdb.ExecuteScalar("SELECT COUNT(*) FROM nx_med_renewal_item WHERE row_id = @row_id", parms[0]) == 0)
+                        cdb.ExecuteNonQuery("INSERT INTO nx_med_renewal_item (row_id, renewal_id, medication_name) VALUES (@row_id, @renewal_id, @medication_name)", parms);
+                    else
+                        cdb.ExecuteNonQuery("UPDATE nx_med_renewal_item SET renewal_id = @renewal_id, medication_name = @medication_name WHERE row_id = @row_id", parms);
+                }
+                return true;
+            }
+            catch (Exception ex)
+            {
+                LastErrorMessage = UtilityFunctions.RecursiveExceptionMessage(ex);
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+                GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
+                return false;
+            }
+        }
     }
 
     /// <summary>The renewal request of an id.</summary>
@@ -847,13 +1042,42 @@ namespace GalraNo.GaldaRel.Documents
 
         public string DocPatientName { get; set; }
 
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_document_action WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_document_action (row_id, emr_doc_id, nx_doc_id, nx_practice_id, person_id, readby_id, read_when, create_timestamp) " +
+                "VALUES (@Id, @emr_doc_id, @nx_doc_id, @nx_practice_id, @person_id, @readby_id, @read_when, @create_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_document_action SET emr_doc_id = @emr_doc_id, nx_doc_id = @nx_doc_id, nx_practice_id = @nx_practice_id, person_id = @person_id, " +
+                "readby_id = @readby_id, read_when = @read_when WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@emr_doc_id", EMRDocId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_doc_id", NxDocId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@person_id", PersonId ?? string.Empty));
+            parms.Add(new SmartParam("@readby_id", ReadbyId ?? string.Empty));
+            parms.Add(new SmartParam("@read_when", ReadWhen));
+            return parms.ToArray();
+        }
+
         public override bool Export(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
             return PortalExport.Export(cdb, this, "DOC_HIST", NxPracticeId, currentUser);
         }
     }
 
-    /// <summary>The file of a document: its name, type and when it was uploaded.</summary>
+    /// <summary>The file of a document: its name, type and when it was uploaded (table nx_document_file).</summary>
     [Serializable]
     public class GaldaRelDocumentFile : NGWebObject
     {
@@ -883,9 +1107,58 @@ namespace GalraNo.GaldaRel.Documents
         public string ExternalId { get; set; }
 
         public string ProviderGuid { get; set; }
+
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            object val = ExtractField(reader, index);
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "DOC_GUID": DocGuid = Convert.ToString(val); return true;
+                case "EXTERNAL_ID": ExternalId = Convert.ToString(val); return true;
+                case "FILE_TYPE": FileType = (DocumentTypes)Convert.ToInt32(val ?? 0); return true;
+                case "FILE_SIZE": FileSize = Convert.ToInt64(val ?? 0); return true;
+                case "FILE_DATA": FileData = val as byte[]; return true;
+                case "DATE_UPLOADED": if (val != null) DateUploaded = Convert.ToDateTime(val); return true;
+                case "PROVIDER_GUID": ProviderGuid = Convert.ToString(val); return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_document_file WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_document_file (row_id, name, doc_guid, external_id, file_type, file_size, file_data, date_uploaded, provider_guid, " +
+                "delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @doc_guid, @external_id, @file_type, @file_size, @file_data, @date_uploaded, @provider_guid, " +
+                "@delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_document_file SET name = @Name, doc_guid = @doc_guid, external_id = @external_id, file_type = @file_type, file_size = @file_size, " +
+                "file_data = @file_data, date_uploaded = @date_uploaded, provider_guid = @provider_guid, delete_ind = @delete_ind, modified_by = @modified_by, " +
+                "modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@doc_guid", DocGuid ?? string.Empty));
+            parms.Add(new SmartParam("@external_id", ExternalId ?? string.Empty));
+            parms.Add(new SmartParam("@file_type", (int)FileType));
+            parms.Add(new SmartParam("@file_size", FileSize));
+            parms.Add(new SmartParam("@file_data", FileData == null ? (object)DBNull.Value : FileData));
+            parms.Add(new SmartParam("@date_uploaded", DateUploaded));
+            parms.Add(new SmartParam("@provider_guid", ProviderGuid ?? string.Empty));
+            return parms.ToArray();
+        }
     }
 
-    /// <summary>A document of a patient at a practice.</summary>
+    /// <summary>A document of a patient at a practice (table nx_patient_document, its file by doc_guid).</summary>
     [Serializable]
     public class GaldaRelPatientDocument : NGWebObject
     {
@@ -919,6 +1192,50 @@ namespace GalraNo.GaldaRel.Documents
 
         public string Comments { get; set; }
 
+        protected override bool SetValue(int index, ref IDataReader reader)
+        {
+            object val = ExtractField(reader, index);
+            switch (reader.GetName(index).Trim().ToUpper())
+            {
+                case "DOC_GUID": DocGuid = Convert.ToString(val); return true;
+                case "NX_PATIENT_ID": NXPatientID = Convert.ToString(val); return true;
+                case "NX_PRACTICE_ID": NXPracticeId = Convert.ToString(val); return true;
+                case "DATE_UPLOADED": if (val != null) DateUploaded = Convert.ToDateTime(val); return true;
+                case "COMMENTS": Comments = Convert.ToString(val); return true;
+                default: return base.SetValue(index, ref reader);
+            }
+        }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_patient_document WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_patient_document (row_id, name, doc_guid, nx_patient_id, nx_practice_id, date_uploaded, comments, " +
+                "delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @doc_guid, @nx_patient_id, @nx_practice_id, @date_uploaded, @comments, " +
+                "@delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_patient_document SET name = @Name, doc_guid = @doc_guid, nx_patient_id = @nx_patient_id, nx_practice_id = @nx_practice_id, " +
+                "date_uploaded = @date_uploaded, comments = @comments, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@doc_guid", DocGuid ?? string.Empty));
+            parms.Add(new SmartParam("@nx_patient_id", NXPatientID ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NXPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@date_uploaded", DateUploaded));
+            parms.Add(new SmartParam("@comments", Comments ?? string.Empty));
+            return parms.ToArray();
+        }
+
         /// <summary>The document type of a file extension (any case, with or without the dot); TXT where none matches.</summary>
         public static DocumentTypes ResolveFileType(string extension)
         {
@@ -943,5 +1260,20 @@ namespace GalraNo.GaldaRel.Documents
         public GaldaRelDocumentFile Document { get; set; }
 
         public GaldaRelPatientDocument PatientDocument { get; set; }
+
+        /// <summary>Saves the file (table nx_document_file) and then the patient's link to it (nx_patient_document); the first failure is the answer.</summary>
+        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            LastErrorMessage = string.Empty;
+            foreach (NGWebObject part in new NGWebObject[] { Document, PatientDocument })
+            {
+                if (part != null && !part.Save(cdb, currentUser))
+                {
+                    LastErrorMessage = part.LastErrorMessage;
+                    return false;
+                }
+            }
+            return true;
+        }
     }
 }
