@@ -206,6 +206,7 @@ Partial Public Class frmRptDesigner
         Dim sTempTableSQL As String
         Dim sDelText As String = Nothing
         Dim iRemoveCloseParen As Integer
+        Dim lRows As Integer
         If UBound(macTempTbls) <= 0 Then Exit Sub 'UBound would be -1 for level one table
         For iTempNext = 1 To UBound(macTempTbls)
 
@@ -362,8 +363,8 @@ Partial Public Class frmRptDesigner
                         End If
                     ElseIf macTempTbls(iTempNext).TempTblType = 6 Then 'A9397
                         iSQLStatement = macFilterFields(iFilter).SQLStatement 'A9397
-                        GetUserPractices(vaSQLData, iTempNext)
-                        Call MMAddFilterCriteriaOneField(vaSQLData, iFilter, "AND", iTempNext, False)
+                        GetUserPractices(vaSQLData, iTempNext, lRows)
+                        If lRows > 0 Then Call MMAddFilterCriteriaOneField(vaSQLData, iFilter, "AND", iTempNext, False)
                         If MMAddFilterCriteriaUseTempTable(macTempTbls(iTempNext).TempTblType, iSQLStatement, iTempNext, iFilter) Then
                             MMAddTableName(iSQLStatement, iTempNext)
                             masFilterWhere(iFilter) = " " & macFilterFields(iFilter).TempTableSQL & " "
