@@ -122,6 +122,7 @@ Public Class MITAREXClaimStatus
     Private sTransactionCreationDate As String
     Private sTransactionCreationTime As String
     Private sTransactionType As String
+    Private sImplementationConventionReference As String
     Private bErrorProcessingRequest As Boolean
     Private sTransactionTraceNumber As String
     ''' <summary>
@@ -792,6 +793,10 @@ fTakeApartSVCRecordFinish:
         Try
             ' ST01 is the three characters after ST and its separator.
             TransactionType = Mid(sRecord, 4, 3)
+            ' ST03, the implementation convention reference (the version, as 005010X212), where the
+            ' segment has one.
+            Dim aElements() As String = Split(Left(sRecord, InStr(sRecord, msSegmentTerminator) - 1), msElementSeparator)
+            If UBound(aElements) >= 3 Then sImplementationConventionReference = aElements(3)
 
             fTakeApartSTRecord = True
         Catch ex As Exception
@@ -850,6 +855,8 @@ fTakeApartSVCRecordFinish:
 
         XML.CreateRoot("Transaction_Information")
         XML.CreateRecord("Transaction_Id", sClearinghouseTransactionReferenceNumber, 0)
+        XML.CreateRecord("ST", " ", 0)
+        XML.CreateRecordChild("ST03", sImplementationConventionReference)
         XML.CreateRecord("Payer", sPayerName, 0)
         ' Len is used as the condition, so the identification record is written only when an
         ' ID was read.

@@ -2,8 +2,9 @@ Imports GalraNo.Core
 Imports GalraNo.Data
 
 ' The 277 import (227) as the claims screen starts it (issue 53): one claim_status row per level converted with
-' statuses, carrying the payer's identification (its qualifier, definition and id) that the converter (028) gives
-' under PAYER_IDENTIFICATION; a provider level with no status of its own is stored only with the levels below it.
+' statuses, carrying the payer's identification (its qualifier, definition and id, under PAYER_IDENTIFICATION) and the
+' version of the transaction's ST03 (claim_version, under ST) that the converter (028) gives; a provider level with no
+' status of its own is stored only with the levels below it.
 Public Class ClaimStatusIssue53Tests
     Implements IDisposable
 
@@ -93,6 +94,14 @@ Public Class ClaimStatusIssue53Tests
         Import(Sample)
         Assert.Equal(New String() {"ACME HEALTH|PI|PI|12345|CITY CLINIC|95305501",
                                    "ACME HEALTH|PI|PI|12345|CITY CLINIC|95305502"}, Rows().ToArray())
+        ' The version of its ST03 (005010X212, not 4050): "R" on each row.
+        Dim versions As New List(Of String)
+        Using reader As New SmartDataReader("SELECT claim_version FROM claim_status WHERE transaction_id = @p0", m_Local, New SmartParam("@p0", TransactionId))
+            While reader.Read()
+                versions.Add(reader.GetString(0))
+            End While
+        End Using
+        Assert.Equal({"R", "R"}, versions)
     End Sub
 
     ' A provider level with a status of its own (its TRN, a current trace number, and STC) is stored on its own as
