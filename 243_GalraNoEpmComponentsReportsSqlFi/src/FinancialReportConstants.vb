@@ -11,6 +11,19 @@ Namespace Global.GalraNo.Epm.Components.Reports
         Friend Const RACE As Short = 2283
         Friend Const ETHNICITY As Short = 2284
     End Module
+
+    ''' <summary>
+    ''' MITAREXReportColumns.SQLStatement of the reason codes by line item report's UDS columns (modRsnCodeLnItm):
+    ''' the steps of its setup that fill them, numbered as its column catalogue leaves them, between the veteran
+    ''' status (102) and the encounter's homeless status (108), as the other line item reports number them.
+    ''' </summary>
+    Friend NotInheritable Class SqlReportConstants
+        Public Const UDS_DESCENDANCY_SQL_STATEMENT As Short = 104
+        Public Const UDS_IHS_ELIG_STAT_SQL_STATEMENT As Short = 105
+        Public Const UDS_TRIBAL_CLASS_SQL_STATEMENT As Short = 106
+        Public Const COMMUNITY_CODE_SQL_STATEMENT As Short = 107
+        Public Const UDS_PRIM_DENTAL_PROV_NAME_SQL_STATEMENT As Short = 109
+    End Class
 End Namespace
 
 Namespace Global.GalraNo.Epm.Components.Reports.Columns

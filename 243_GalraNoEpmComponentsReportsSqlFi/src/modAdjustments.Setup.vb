@@ -17,15 +17,10 @@ Partial Module modAdjustments
             "family_size_nbr integer null, family_income numeric(19,2) null, refused_to_report_ind char(1) null")
         sTbl = gacTempTbls(1).TempTblName
 
-        gacTransTS(87).Sql = LineItemUpdate(sTbl, "hist_family_size_nbr = sfa.family_size_nbr~ hist_family_income = sfa.family_income~ percentage_discount = sfa.percentage_discount~ " &
-            "sliding_fee_sched_dtl_desc = sfs.description",
-            "sliding_fee_adjustment_log sfa LEFT OUTER JOIN sliding_fee_sch_dtl_descs sfs ON (sfa.sliding_fee_id = sfs.sliding_fee_id and sfa.sliding_fee_detail_id = sfs.sliding_fee_detail_id)",
-            sTbl & ".charge_id = sfa.charge_id and sfa.sliding_fee_action = 'O'")
+        gacTransTS(87).Sql = LineItemSlidingFee(sTbl)
         ' The payments report's poverty step (103) has no column here.
         gacTransTS(104).Sql = vbNullString
-        gacTransTS(105).Sql = LineItemUpdate(sTbl, "family_size_nbr = afi.family_size_nbr~ family_income = afi.family_income~ refused_to_report_ind = afi.refused_to_report_ind",
-            "patient pat, practice_person_family_info afi", "pat.practice_id = " & sTbl & ".practice_id and pat.person_id = " & sTbl & ".person_id and afi.practice_id = pat.practice_id and " &
-            "afi.person_id = pat.person_id and " & sTbl & ".begin_date_of_service between afi.eff_date and afi.exp_date")
+        gacTransTS(105).Sql = LineItemFamily(sTbl)
         gcTrans.Columns = gcTrans.Columns & ", sliding_fee_sched_dtl_desc, hist_family_size_nbr, hist_family_income, percentage_discount, family_size_nbr, family_income, refused_to_report_ind"
 
         Call NGSetupAdjustmentsCols()

@@ -27,6 +27,21 @@ Friend Module modLineItemTransSql
                               sTbl & "." & sIdCol & " = ml.mstr_list_item_id and ml.mstr_list_type = '" & sType & "'")
     End Function
 
+    ''' <summary>The line item's sliding fee adjustment (its schedule's description, the family size and income it was made for and its discount).</summary>
+    Friend Function LineItemSlidingFee(ByVal sTbl As String) As String
+        Return LineItemUpdate(sTbl, "hist_family_size_nbr = sfa.family_size_nbr~ hist_family_income = sfa.family_income~ percentage_discount = sfa.percentage_discount~ " &
+            "sliding_fee_sched_dtl_desc = sfs.description",
+            "sliding_fee_adjustment_log sfa LEFT OUTER JOIN sliding_fee_sch_dtl_descs sfs ON (sfa.sliding_fee_id = sfs.sliding_fee_id and sfa.sliding_fee_detail_id = sfs.sliding_fee_detail_id)",
+            sTbl & ".charge_id = sfa.charge_id and sfa.sliding_fee_action = 'O'")
+    End Function
+
+    ''' <summary>The patient's family size and income in force on the date of service.</summary>
+    Friend Function LineItemFamily(ByVal sTbl As String) As String
+        Return LineItemUpdate(sTbl, "family_size_nbr = afi.family_size_nbr~ family_income = afi.family_income~ refused_to_report_ind = afi.refused_to_report_ind",
+            "patient pat, practice_person_family_info afi", "pat.practice_id = " & sTbl & ".practice_id and pat.person_id = " & sTbl & ".person_id and afi.practice_id = pat.practice_id and " &
+            "afi.person_id = pat.person_id and " & sTbl & ".begin_date_of_service between afi.eff_date and afi.exp_date")
+    End Function
+
     ''' <summary>
     ''' The step of this report that the payments report numbers iStep: the adjustments report puts a step of
     ''' its own before each of the numbers of aiShift (its sliding fee and family steps and one more), so each
@@ -41,14 +56,49 @@ Friend Module modLineItemTransSql
     End Function
 
     ''' <summary>
+    ''' Renumbers the steps that SetupLineItemTrans built in the payments report's numbering to a report that
+    ''' numbers them otherwise (iSteps the last): aiMoves holds pairs of the payments report's number and the
+    ''' report's own (0: no column of the report names it, and it goes); a step of no pair keeps its number, and
+    ''' one that the payments report leaves empty has nothing to move.
+    ''' </summary>
+    Friend Sub MoveLineItemSteps(ByVal iSteps As Short, ByVal aiMoves() As Short)
+        Dim i As Short
+        Dim aiTo() As Short
+        Dim acSteps() As MITAREXTransTSType = gacTransTS
+        Dim ayTypes() As Byte = gayFilterSQLType
+
+        ReDim aiTo(UBound(acSteps))
+        For i = 1 To UBound(acSteps)
+            aiTo(i) = i
+        Next i
+        For i = 0 To CShort(UBound(aiMoves) - 1) Step 2
+            aiTo(aiMoves(i)) = aiMoves(i + 1)
+        Next i
+
+        ReDim gacTransTS(iSteps)
+        ReDim gayFilterSQLType(iSteps)
+        For i = 1 To iSteps
+            gacTransTS(i) = New MITAREXTransTSType
+            gayFilterSQLType(i) = Union_All_Only
+        Next i
+        For i = 1 To UBound(acSteps)
+            If aiTo(i) > 0 And acSteps(i).Sql <> vbNullString Then
+                gacTransTS(aiTo(i)) = acSteps(i)
+                gayFilterSQLType(aiTo(i)) = ayTypes(i)
+            End If
+        Next i
+    End Sub
+
+    ''' <summary>
     ''' A line item transaction report (sType 'C' payments, 'A' adjustments): one row per line item
     ''' (trans_detail) of each transaction of the type, its amount sAmtCol; the temp tables of its list tabs
     ''' (the code tab iCodeTab), the numbered steps that its columns name in their SQLStatement (iSteps the
     ''' last; numbered as the payments report numbers them, moved by aiShift), its filter fields and the final
     ''' select. sExtraCols declares the work table's columns that only the report's own steps fill; sAmtExpr is
-    ''' the line item's amount where it is not trans_detail's column of that name.
+    ''' the line item's amount where it is not trans_detail's column of that name; sAlias the work table's alias
+    ''' in the final select (the columns that name it, as "fin.name", and the list tabs on the filled table).
     ''' </summary>
-    Friend Sub SetupLineItemTrans(ByVal sType As String, ByVal sAmtCol As String, ByVal iCodeTab As Short, ByVal iSteps As Short, ByVal aiShift() As Short, ByVal sExtraCols As String, Optional ByVal sAmtExpr As String = "")
+    Friend Sub SetupLineItemTrans(ByVal sType As String, ByVal sAmtCol As String, ByVal iCodeTab As Short, ByVal iSteps As Short, ByVal aiShift() As Short, ByVal sExtraCols As String, Optional ByVal sAmtExpr As String = "", Optional ByVal sAlias As String = "f")
         Dim i As Short
         Dim sSQL As String
         Dim sToday As String = gcODBC.DBGetDateTime("YYYYMMDD")
@@ -398,17 +448,17 @@ Friend Module modLineItemTransSql
                 sTbl & ".icd9cm_code_id" & sSQL & " = dcm.diagnosis_code_id and pmi.practice_id = " & sTbl & ".practice_id")
         Next i
 
-        SetupLineItemTransFilterFields(sToday, iCodeTab, sPayCodeTbl, sPracTbl, sFinClsTbl, sPayerTbl, sPatTypeTbl, sLocTbl, sAttendTbl, sReferTbl)
+        SetupLineItemTransFilterFields(sToday, iCodeTab, sPayCodeTbl, sPracTbl, sFinClsTbl, sPayerTbl, sPatTypeTbl, sLocTbl, sAttendTbl, sReferTbl, sAlias)
 
         gcTrans = New MITAREXTransType
         With gcTrans
             .Init()
             .Trans = "select"
-            .Table = sTbl & " f LEFT OUTER JOIN code_tables c ON (f.source = c.code and c.code_type = 'sys_trsrc') " &
-                "LEFT OUTER JOIN tran_code_mstr tr ON f.tran_code_id = tr.tran_code_id " &
-                "LEFT OUTER JOIN user_mstr um ON f.created_by = um.user_id " &
-                "LEFT OUTER JOIN user_mstr um2 ON f.modified_by = um2.user_id "
-            .Columns = "practice_name, section_name, location_name, location_subgrouping1_desc, location_subgrouping2_desc, post_date, closing_date, override_closing_date, batch_date, batch_nbr, " &
+            .Table = sTbl & " " & sAlias & " LEFT OUTER JOIN code_tables c ON (" & sAlias & ".source = c.code and c.code_type = 'sys_trsrc') " &
+                "LEFT OUTER JOIN tran_code_mstr tr ON " & sAlias & ".tran_code_id = tr.tran_code_id " &
+                "LEFT OUTER JOIN user_mstr um ON " & sAlias & ".created_by = um.user_id " &
+                "LEFT OUTER JOIN user_mstr um2 ON " & sAlias & ".modified_by = um2.user_id "
+            .Columns = Replace("practice_name, section_name, location_name, location_subgrouping1_desc, location_subgrouping2_desc, post_date, closing_date, override_closing_date, batch_date, batch_nbr, " &
                 "batch_description, tracking_desc_40, transaction_notes, source_nbr, enc_nbr, source_type_desc, f.name, f.person_nbr, f.address_line_1, f.address_line_2, f.city, f.state, f.zip, " &
                 "f.country_id, f.county_desc, sex_desc, date_of_birth, patient_age, patient_age_unformatted, patient_age_in_months, patient_age_dos_unformatted, patient_age_in_months_on_dos, " &
                 "med_rec_nbr, insured_last_name, insured_first_name, insured_middle_name, patient_type_desc, case_num, case_desc, case_sts, case_emp_name, charge_amt, approved_amt, allowed_amt, " &
@@ -431,7 +481,7 @@ Friend Module modLineItemTransSql
                 "uds_homeless_status_desc, uds_migrant_worker_status_desc, uds_language_barrier_desc, uds_primary_med_coverage_desc, race_desc, ethnicity_desc, uds_tribal_affiliation_desc, " &
                 "uds_blood_quantum_desc, uds_school_hlth_ctr_desc, uds_pub_hsng_pri_care_desc, uds_veteran_status_desc, uds_descendancy_desc, uds_ihs_elig_status_desc, uds_tribal_class_desc, " &
                 "community_code_desc, uds_consent_to_treat_ind, uds_consent_to_treat_date, enc_homeless_status_desc, primary_dental_prov_name, ent_batch_nbr, ent_batch_date, prim_enc_rate_sim, " &
-                "prim_enc_rate_amt, sec_enc_rate_sim, sec_enc_rate_amt, ter_enc_rate_sim, ter_enc_rate_amt, cc_vendor_processor_name, merchant_id, trans_batch_category, f.location_id"
+                "prim_enc_rate_amt, sec_enc_rate_sim, sec_enc_rate_amt, ter_enc_rate_sim, ter_enc_rate_amt, cc_vendor_processor_name, merchant_id, trans_batch_category, f.location_id", " f.", " " & sAlias & ".")
             .Where = vbNullString
             ' SortOrder 1 to 5: Prac Name, Loc Name, Post Date, Bt Dt, Bt Nbr.
             .OrderBy = "order by practice_name, location_name, post_date, batch_date, batch_nbr"
@@ -446,7 +496,7 @@ Friend Module modLineItemTransSql
     ''' provider tabs on the filled work table (f).
     ''' </summary>
     Private Sub SetupLineItemTransFilterFields(ByVal sToday As String, ByVal iCodeTab As Short, ByVal sPayCodeTbl As String, ByVal sPracTbl As String, ByVal sFinClsTbl As String,
-                                            ByVal sPayerTbl As String, ByVal sPatTypeTbl As String, ByVal sLocTbl As String, ByVal sAttendTbl As String, ByVal sReferTbl As String)
+                                            ByVal sPayerTbl As String, ByVal sPatTypeTbl As String, ByVal sLocTbl As String, ByVal sAttendTbl As String, ByVal sReferTbl As String, ByVal sAlias As String)
         Dim iStep As Short
         Dim n As Short = 0
 
@@ -494,13 +544,13 @@ Friend Module modLineItemTransSql
             .CaptionInfo = "Unposted Transactions"
         End With
         n += 1
-        SetLineItemTabFilter(gacFilterFields(n), BelraVo.TT_PATIENT_TYPE, BOTH_SQL, "AND f.patient_type_id = " & sPatTypeTbl & ".pat_type_id ")
+        SetLineItemTabFilter(gacFilterFields(n), BelraVo.TT_PATIENT_TYPE, BOTH_SQL, "AND " & sAlias & ".patient_type_id = " & sPatTypeTbl & ".pat_type_id ")
         n += 1
-        SetLineItemTabFilter(gacFilterFields(n), BelraVo.TT_LOCATION, BOTH_SQL, "AND f.location_id = " & sLocTbl & ".location_id ")
+        SetLineItemTabFilter(gacFilterFields(n), BelraVo.TT_LOCATION, BOTH_SQL, "AND " & sAlias & ".location_id = " & sLocTbl & ".location_id ")
         n += 1
-        SetLineItemTabFilter(gacFilterFields(n), BelraVo.TT_RENDERING_PROVIDER, BOTH_SQL, "AND f.rendering_provider_id = " & sAttendTbl & ".provider_id ")
+        SetLineItemTabFilter(gacFilterFields(n), BelraVo.TT_RENDERING_PROVIDER, BOTH_SQL, "AND " & sAlias & ".rendering_provider_id = " & sAttendTbl & ".provider_id ")
         n += 1
-        SetLineItemTabFilter(gacFilterFields(n), BelraVo.TT_REFERRING_PROVIDER, BOTH_SQL, "AND f.refer_provider_id = " & sReferTbl & ".provider_id ")
+        SetLineItemTabFilter(gacFilterFields(n), BelraVo.TT_REFERRING_PROVIDER, BOTH_SQL, "AND " & sAlias & ".refer_provider_id = " & sReferTbl & ".provider_id ")
     End Sub
 
     Private Sub SetLineItemDateFilter(ByVal oField As MITAREXRptFilterFields, ByVal sColumn As String, ByVal sCaption As String, ByVal iStep As Short, ByVal sToday As String, ByVal bInclude As Boolean)
