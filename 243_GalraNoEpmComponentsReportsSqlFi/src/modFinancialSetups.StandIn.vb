@@ -1,5 +1,5 @@
 ' Stand-in for the report setups that MITAREXFinancialRpts calls and whose SQL statements and temp
-' tables no part holds (the monthly transaction summary and detail reports and collection receivable): each stops with an error that the report
+' tables no part holds (the monthly transaction summary and detail reports): each stops with an error that the report
 ' listing (129) shows, as 082's general statements setup does, instead of handing the designer an empty
 ' or made-up report.
 Module modFinancialSetupsStandIn
@@ -18,10 +18,6 @@ Module modFinancialSetupsStandIn
 
     Public Sub NGSetupMonthlyTransSummaryPrimaryPayer()
         NotAvailable("monthly transaction summary by primary payer")
-    End Sub
-
-    Public Sub NGSetupCollectionReceivable(ByVal bPrimaryPayer As Boolean, ByVal sReportName As String)
-        NotAvailable("collection receivable")
     End Sub
 
 End Module

@@ -71,6 +71,16 @@ Public Class Issue51ReasonPayerCollectionTests
         f.txtFilterEndDate(index).CtlText = [to]
     End Sub
 
+    ''' <summary>Sets the filter screen's as-of date (its first single date).</summary>
+    Private Shared Sub AsOf(ByVal filter As Form, ByVal [date] As String)
+        Dim f As Object = filter
+        Dim cbo As Object = f.cboFilterSingleDate(0S)
+        For j As Integer = 0 To CInt(cbo.ListCount) - 1
+            If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
+        Next
+        f.txtSingleDate(0S).CtlText = [date]
+    End Sub
+
     ''' <summary>Clicks the list button of the filter screen's tab of the report's temp table of that type.</summary>
     Private Shared Sub OpenTab(ByVal filter As Form, ByVal tabType As Integer)
         Dim tables = CType(filter.GetType().GetField("macTempTbls", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(filter), Array)
@@ -139,6 +149,30 @@ Public Class Issue51ReasonPayerCollectionTests
         Assert.Equal("Acme Health", row(report.Columns.IndexOf("Payer Name")))
         Assert.Equal("954401", row(report.Columns.IndexOf("E/I/A/B")))
         Assert.Equal("-$60.00", row(report.Columns.IndexOf("Pay Amt")))
+    End Sub
+
+    ' Receivable analysis by type: as of 03/31/2025, aged from the date of service, with Dr Gamma picked, adjustment 4,
+    ' payment 1 and refund 7 (the line items of his charge processed by then) under their types, as the payer's amounts.
+    <Fact>
+    Public Sub ReceivableAnalysisByTypeAsOfADateAndAPickedRenderingProvider()
+        Exec("UPDATE charges SET closing_date = '2025-03-05' WHERE practice_id = @p0", Practice)
+        Dim report = RunReport(Sub() modReportListings.MMRptCollectionReceivable(False, "TYPE"),
+                               Sub(filter)
+                                   AsOf(filter, "03/31/2025")
+                                   ' The aging date picked in the drop-down list (its rows, which the list sorts).
+                                   Dim aging As Object = CObj(filter).cboAgingDates
+                                   For k As Integer = 0 To CInt(aging.ListCount) - 1
+                                       If CStr(aging.ListItems.Item(k).Text) = "Date of Service" Then aging.ListIndex = k
+                                   Next
+                                   OpenTab(filter, 2)
+                               End Sub, dialog:=Take(Gamma))
+        Assert.Empty(report.Messages)
+        Assert.Contains("As of 3/31/2025", report.Header)
+        ' The rows of each type (its group, in the order of the types' names), then the type's totals.
+        Dim rows = report.Rows.Where(Function(r) r(report.Columns.IndexOf("Name")) <> "").ToList()
+        Assert.Equal({"-$15.00", "-$60.00", "$20.00"}, rows.Select(Function(r) r(report.Columns.IndexOf("Ins Amt"))))
+        Assert.All(rows, Sub(r) Assert.Equal("Best Care", r(report.Columns.IndexOf("Payer Name"))))
+        Assert.All(rows, Sub(r) Assert.Equal("954401", r(report.Columns.IndexOf("E/I/A/B"))))
     End Sub
 
 End Class
