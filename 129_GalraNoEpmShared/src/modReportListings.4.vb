@@ -413,11 +413,11 @@ Partial Public Module modReportListings
     ''' </summary>
     Public Sub MMRptAdjustmentsPrimaryPayer()
         'build and run the report
-        Dim RptSvTempTables() As Object
-        Dim RptSvReportFilterFields() As Object
-        Dim RptSvReportColumns() As Object
-        Dim RptSvTransSQL() As Object
-        Dim RptSvReportFilterSQLType As Object
+        Dim RptSvTempTables() As GalraNo.Epm.Components.Reports.TempTables.BelraVo
+        Dim RptSvReportFilterFields() As GalraNo.Epm.Components.Reports.FilterFields.MITAREXRptFilterFields
+        Dim RptSvReportColumns() As GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns
+        Dim RptSvTransSQL() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType
+        Dim RptSvReportFilterSQLType() As Byte
         Dim Report As Object
         Dim Prop As GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
         Dim RptFinancial As Object
@@ -508,11 +508,11 @@ Partial Public Module modReportListings
     ''' </summary>
     Public Sub MMRptRefundsPrimaryPayer()
         'build and run the report
-        Dim RptSvTempTables() As Object
-        Dim RptSvReportFilterFields() As Object
-        Dim RptSvReportColumns() As Object
-        Dim RptSvTransSQL() As Object
-        Dim RptSvReportFilterSQLType As Object
+        Dim RptSvTempTables() As GalraNo.Epm.Components.Reports.TempTables.BelraVo
+        Dim RptSvReportFilterFields() As GalraNo.Epm.Components.Reports.FilterFields.MITAREXRptFilterFields
+        Dim RptSvReportColumns() As GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns
+        Dim RptSvTransSQL() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType
+        Dim RptSvReportFilterSQLType() As Byte
         Dim Report As Object
         Dim Prop As GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties
         Dim RptFinancial As Object

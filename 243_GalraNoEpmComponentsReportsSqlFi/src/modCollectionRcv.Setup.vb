@@ -17,6 +17,23 @@ Partial Module modCollectionRcv
         MonthSort = 25706
     End Enum
 
+    ''' <summary>The UDS ids of the patient (and the encounter's homeless status) that the statements select, by the names of
+    ''' their id and description columns, with their list types and column headings and aliases.</summary>
+    Private ReadOnly masUds(,) As Object = {{"uds_homeless_status", "uds_homeless_status", "Homeless Status", UDS_HOMELESS_STATUS},
+        {"uds_migrant_worker_status", "uds_migrant_worker_status", "Migrant Worker", UDS_MIGRANT_WORKER_STATUS},
+        {"uds_language_barrier", "uds_language_barrier", "Language Barrier", UDS_LANGUAGE_BARRIER},
+        {"uds_primary_med_coverage", "uds_primary_med_coverage", "Primary Medical", UDS_PRIMARY_MED},
+        {"ethnicity", "ethnicity", "Ethnicity", Components.Reports.ApplicationReportConstants.ETHNICITY},
+        {"uds_tribal_affiliation", "uds_tribal_affiliation", "Tribal Affiliation", UDS_TRIBAL_AFFILATION},
+        {"uds_blood_quantum", "uds_blood_quantum", "Blood Quantum", UDS_BLOOD_QUANTUM},
+        {"uds_school_hlth_ctr", "uds_school_hlth_ctr", "School Based Hlth Care", UDS_SCHOOL_BASED_HEALTH_CENTER},
+        {"uds_pub_hsng_pri_care", "uds_pub_hsng_pri_care", "Public Housing Primary", UDS_PUBLIC_HOUSING_PRIMARY_CARE},
+        {"uds_descendancy", "uds_descendancy", "Descendancy", UDS_DESCENDANCY},
+        {"uds_ihs_elig_status", "uds_ihs_elig_status", "IHS Eligibility Status", UDS_ELIG_IHS_STATUS},
+        {"uds_tribal_class", "uds_tribal_class", "Classfication/Beneficiary", UDS_TRIBAL_CLASS},
+        {"community_code", "community_code", "Community Code", UDS_COMMUNITY_CODE},
+        {"enc_homeless_status", "uds_homeless_status", "Enc Homeless Status", UDS_ENC_HOMELESS_STATUS}}
+
     ''' <summary>
     ''' The receivable analysis (129's MMRptCollectionReceivable: sReportName "TYPE" by type, "AGE" by age, any
     ''' other by month): the posted payments, adjustments and refunds processed by the as-of date, each type with
@@ -64,11 +81,11 @@ Partial Module modCollectionRcv
         gacTempTbls(5).TempTblType = BelraVo.TT_LOCATION
 
         ' Steps: 1 the work table; 2 to 22 the seven statements of each type (payments, adjustments, refunds);
-        ' 23 to 39 the names of the ids.
+        ' 23 to 56 the names of the ids.
         gacTransTS = Nothing
-        ReDim gacTransTS(39)
+        ReDim gacTransTS(56)
         gayFilterSQLType = Nothing
-        ReDim gayFilterSQLType(39)
+        ReDim gayFilterSQLType(56)
         For i = 1 To UBound(gacTransTS)
             gacTransTS(i) = New MITAREXTransTSType
             gayFilterSQLType(i) = Union_All_Only
@@ -96,7 +113,12 @@ Partial Module modCollectionRcv
             "uds_consent_to_treat_ind char(1) null, uds_descendancy_id uniqueidentifier null, uds_ihs_elig_status_id uniqueidentifier null, uds_tribal_class_id uniqueidentifier null, " &
             "uds_consent_to_treat_date char(8) null, community_code_id uniqueidentifier null, primary_dental_prov_id uniqueidentifier null, enc_homeless_status_id uniqueidentifier null, " &
             "prim_enc_rate_sim varchar(13) null, prim_enc_rate_amt numeric(19,2) null, sec_enc_rate_sim varchar(13) null, sec_enc_rate_amt numeric(19,2) null, " &
-            "ter_enc_rate_sim varchar(13) null, ter_enc_rate_amt numeric(19,2) null)" & gcODBC.CreateTempTableOnCommitPreserveRows()
+            "ter_enc_rate_sim varchar(13) null, ter_enc_rate_amt numeric(19,2) null, enc_rendering_name varchar(78) null, uds_veteran_status_desc varchar(100) null, " &
+            "primary_dental_prov_name varchar(75) null"
+        For i = 0 To CShort(UBound(masUds, 1))
+            gacTransTS(1).Sql = gacTransTS(1).Sql & ", " & masUds(i, 0) & "_desc varchar(100) null"
+        Next i
+        gacTransTS(1).Sql = gacTransTS(1).Sql & ")" & gcODBC.CreateTempTableOnCommitPreserveRows()
 
         '2 to 22. Each type's line items (summed, with their age: the aging statements) and unapplied amounts.
         iStep = 1
@@ -139,6 +161,14 @@ Partial Module modCollectionRcv
         gacTransTS(38).Sql = "UPDATE " & sTbl & " SET midlevel_name = (SELECT pm.description FROM provider_mstr pm WHERE " & sTbl & ".midlevel_id = pm.provider_id), " &
             "supervisor_provider_name = (SELECT pm.description FROM provider_mstr pm WHERE " & sTbl & ".supervisor_provider_id = pm.provider_id)"
         gacTransTS(39).Sql = LineItemUpdate(sTbl, "outsource_agency_desc = a.description", "agency_mstr a", sTbl & ".outsource_agency_id = a.agency_id")
+        '40 to 53. The UDS descriptions of the patient (and the encounter's homeless status); 54 the veteran status;
+        ' 55 the primary dental provider; 56 the encounter's rendering provider.
+        For i = 0 To CShort(UBound(masUds, 1))
+            gacTransTS(40 + i).Sql = LineItemListDesc(sTbl, masUds(i, 0) & "_desc", masUds(i, 0) & "_id", masUds(i, 1))
+        Next i
+        gacTransTS(54).Sql = LineItemUpdate(sTbl, "uds_veteran_status_desc = ct.description", "code_tables ct", sTbl & ".uds_veteran_status = ct.code and ct.code_type = 'uds_veteran_status'")
+        gacTransTS(55).Sql = LineItemUpdate(sTbl, "primary_dental_prov_name = pm.description", "provider_mstr pm", sTbl & ".primary_dental_prov_id = pm.provider_id")
+        gacTransTS(56).Sql = LineItemUpdate(sTbl, "enc_rendering_name = pm.description", "provider_mstr pm", sTbl & ".enc_rendering_id = pm.provider_id")
 
         ' The as-of date on each type's seven statements (the process dates by it, and the ^2 of the aging
         ' statements), the aging date (^1), and the practice, rendering provider, payer and location tabs on the
@@ -185,7 +215,7 @@ Partial Module modCollectionRcv
         Dim sSuffix As String
 
         Erase gacColumns
-        ReDim gacColumns(64)
+        ReDim gacColumns(90)
         For i = 1 To UBound(gacColumns)
             gacColumns(i) = New MITAREXReportColumns()
             gacColumns(i).FilterType = ColumnFilterType.NONE
@@ -205,12 +235,12 @@ Partial Module modCollectionRcv
             gacColumns(j).ColumnGroupBy = True
             gacColumns(j).SortOrder = 2
         End If
-        AddRcvColumn(j, "Month", IIf(sReportName = "TYPE" Or sReportName = "AGE", 0, 90), "month_name", CollectionRcvAls.MonthName)
-        AddRcvColumn(j, "Month Sort", -1, "month_sort", CollectionRcvAls.MonthSort)
+        AddRcvColumn(j, "Month", IIf(sReportName = "TYPE" Or sReportName = "AGE", 0, 50), "month_sort", CollectionRcvAls.MonthSort)
         If sReportName <> "TYPE" And sReportName <> "AGE" Then
+            gacColumns(j).ColumnGroupBy = True
             gacColumns(j).SortOrder = 2
-            gacColumns(j - 1).ColumnGroupBy = True
         End If
+        AddRcvColumn(j, "Month Name", IIf(sReportName = "TYPE" Or sReportName = "AGE", 0, 90), "month_name", CollectionRcvAls.MonthName)
         AddRcvColumn(j, "Age", IIf(sReportName = "AGE", 40, 0), "charge_age", CollectionRcvAls.ChargeAge)
         gacColumns(j).FilterType = ColumnFilterType.GENERAL_NBR
         If sReportName = "AGE" Then gacColumns(j).SortOrder = 2
@@ -228,6 +258,8 @@ Partial Module modCollectionRcv
         gacColumns(j).SQLColumn = "first_name, middle_name, last_name"
         gacColumns(j).FormatCol = MI_NAME
         AddRcvColumn(j, "Per Nbr", 0, "person_nbr", PF_PERSON_NBR)
+        AddRcvColumn(j, "Pat Age", 0, "patient_age", Components.Reports.ApplicationReportConstants.PAT_AGE)
+        gacColumns(j).FormatCol = DECIMALCOLUMN2
         AddRcvColumn(j, "Dt of Svc", 0, "begin_date_of_service", DT_SVC_DT)
         gacColumns(j).FormatCol = DATETYPE
         gacColumns(j).ColumnDetailGroupByName = "begin_date_of_service"
@@ -250,6 +282,7 @@ Partial Module modCollectionRcv
         AddRcvColumn(j, "Admitting", 0, "admit_provider_name", ADMITPR_PROV)
         AddRcvColumn(j, "Fst Consult", 0, "consult1_provider_name", CONSULT1)
         AddRcvColumn(j, "Sec Consult", 0, "consult2_provider_name", CONSULT2)
+        AddRcvColumn(j, "Enc Rendering", 0, "enc_rendering_name", PF_REND_PROV, "56")
         AddRcvColumn(j, "Supervisor", 0, "supervisor_provider_name", SUPERV, "38")
         AddRcvColumn(j, "Addtl Prov", 0, "midlevel_name", MID_PROV, "38")
         AddRcvColumn(j, "Facility", 0, "facility_name", FACILITY, "37")
@@ -268,6 +301,15 @@ Partial Module modCollectionRcv
         gacColumns(j).FormatCol = DISPLAYZIP
         AddRcvColumn(j, "County", 0, "county_desc", PT_CNT_DESC, "35")
         AddRcvColumn(j, "Gender Desc", 0, "sex_desc", SEX_DESC, "36")
+        For i = 0 To CShort(UBound(masUds, 1))
+            AddRcvColumn(j, CStr(masUds(i, 2)), 0, masUds(i, 0) & "_desc", CShort(masUds(i, 3)), CStr(40 + i))
+        Next i
+        AddRcvColumn(j, "Veteran Status", 0, "uds_veteran_status_desc", UDS_VETERAN_STATUS, "54")
+        AddRcvColumn(j, "Consent To Treat Ind", 0, "uds_consent_to_treat_ind", UDS_CONSENT_TO_TREAT_IND)
+        gacColumns(j).FormatCol = GENERALYESNOTYPE
+        AddRcvColumn(j, "Consent To Treat Date", 0, "uds_consent_to_treat_date", UDS_CONSENT_TO_TREAT_DATE)
+        gacColumns(j).FormatCol = DATETYPE
+        AddRcvColumn(j, "Prim Dental Prov Name", 0, "primary_dental_prov_name", UDS_PRIM_DENT_PROV_NAME, "55")
         AddRcvColumn(j, "Prim Enc Rate SIM", 0, "prim_enc_rate_sim", PRIM_ENC_RATE_SIM)
         AddRcvColumn(j, "Prim Enc Rate Amt", 0, "prim_enc_rate_amt", PRIM_ENC_RATE_AMT)
         AddRcvColumn(j, "Sec Enc Rate SIM", 0, "sec_enc_rate_sim", SEC_ENC_RATE_SIM)

@@ -138,17 +138,21 @@ Public Class Issue51ReasonPayerCollectionTests
         Next
     End Sub
 
-    ' Payments by the encounter's primary payer: the same filters leave payment 1's line item under Acme, the
-    ' encounter's primary payer (the payment names Best).
+    ' Payments, adjustments and refunds by the encounter's primary payer: the same filters leave the one line item of
+    ' the kind under Acme, the encounter's primary payer (the transactions name Best).
     <Fact>
-    Public Sub PaymentsByEncounterPayerNarrowedByPostDatesAndAPickedRenderingProvider()
-        Dim report = RunReport(AddressOf modReportListings.MMRptPaymentsPrimaryPayer, AddressOf MarchAndGamma, dialog:=Take(Gamma))
-        Assert.Empty(report.Messages)
-        Assert.Equal({"Tran 1"}, report.Column("Track Desc").Where(Function(v) v <> "").ToArray())
-        Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("Track Desc")) = "Tran 1")
-        Assert.Equal("Acme Health", row(report.Columns.IndexOf("Payer Name")))
-        Assert.Equal("954401", row(report.Columns.IndexOf("E/I/A/B")))
-        Assert.Equal("-$60.00", row(report.Columns.IndexOf("Pay Amt")))
+    Public Sub TransactionsByEncounterPayerNarrowedByPostDatesAndAPickedRenderingProvider()
+        For Each kind In {New Object() {CType(AddressOf modReportListings.MMRptPaymentsPrimaryPayer, Action), "Tran 1", "Pay Amt", "-$60.00"},
+                          New Object() {CType(AddressOf modReportListings.MMRptAdjustmentsPrimaryPayer, Action), "Tran 4", "Adj Amt", "-$15.00"},
+                          New Object() {CType(AddressOf modReportListings.MMRptRefundsPrimaryPayer, Action), "Tran 7", "Ref Amt", "$20.00"}}
+            Dim report = RunReport(CType(kind(0), Action), AddressOf MarchAndGamma, dialog:=Take(Gamma))
+            Assert.Empty(report.Messages)
+            Assert.Equal({CStr(kind(1))}, report.Column("Track Desc").Where(Function(v) v <> "").ToArray())
+            Dim row = report.Rows.First(Function(r) r(report.Columns.IndexOf("Track Desc")) = CStr(kind(1)))
+            Assert.Equal("Acme Health", row(report.Columns.IndexOf("Payer Name")))
+            Assert.Equal("954401", row(report.Columns.IndexOf("E/I/A/B")))
+            Assert.Equal(CStr(kind(3)), row(report.Columns.IndexOf(CStr(kind(2)))))
+        Next
     End Sub
 
     ' Receivable analysis by type: as of 03/31/2025, aged from the date of service, with Dr Gamma picked, adjustment 4,
