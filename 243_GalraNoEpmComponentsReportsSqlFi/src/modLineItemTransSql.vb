@@ -493,7 +493,7 @@ Friend Module modLineItemTransSql
     ''' The line item transactions' filter fields: the post, process and transaction dates, the source types and the
     ''' unposted option on the line item inserts (2 to 5); the transaction code, practice, financial class
     ''' and payer tabs on the same inserts; the patient type, location, rendering and referring
-    ''' provider tabs on the filled work table (f).
+    ''' provider tabs on the filled work table (sAlias).
     ''' </summary>
     Private Sub SetupLineItemTransFilterFields(ByVal sToday As String, ByVal iCodeTab As Short, ByVal sPayCodeTbl As String, ByVal sPracTbl As String, ByVal sFinClsTbl As String,
                                             ByVal sPayerTbl As String, ByVal sPatTypeTbl As String, ByVal sLocTbl As String, ByVal sAttendTbl As String, ByVal sReferTbl As String, ByVal sAlias As String)
