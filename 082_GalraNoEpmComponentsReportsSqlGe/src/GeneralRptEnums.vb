@@ -62,7 +62,7 @@ Friend Enum Dissimilar As Byte
     TY = 38         ' mmTaskSourceTypeTempTbl (task_source_type)
     CB = 39         ' mmTaskCompletedByTempTbl (completed_by_user_id)
     AP = 100        ' mmTaskApprovalTempTbl
-    PrefA = 101     ' mmPrefLocationsTempTbl
+    PrefA = 109     ' mmTaskApprovalActionStatusTempTbl (approval_status_code, as its filter joins it)
     SF = 107        ' mmTaskSubGrouping1TempTbl
     SS = 108        ' mmTaskSubGrouping2TempTbl
 End Enum
@@ -84,8 +84,8 @@ End Enum
 Friend Enum FilterTypes As Byte
     FTDateRange = 2             ' mmReportDateType
     FTNumeric = 3               ' mmReportNumericType
-    FTGroupBy = 202             ' unique
-    FTRowFilter = 203           ' unique
+    FTGroupBy = 6               ' mmReportCharType
+    FTRowFilter = 1             ' mmReportNoFilterType: not included in any drop downs
 End Enum
 
 ''' <summary>MITAREXReportColumns.FormatCol (patient case); 170 TransTypeFormat.</summary>
@@ -557,8 +557,9 @@ Friend Module GeneralRptCodes
     Friend Const SQLDate As Short = 22         ' the "Expired Tasks" filter: mmSingleCheckBoxFilter
     ' MITAREXRptFilterFields.DateType; 037 DateComboSelections.mmDtToday, as modTasks.2 sets it.
     Friend Const DateRangeHistory As Byte = 1
-    ' MITAREXRptFilterFields.SQLStatement: 0 ties a filter to none of the steps (they run from 1).
-    Friend Const NoSQL As Short = 0
+    ' MITAREXRptFilterFields.SQLStatement: -1 ties a filter to none of the steps but to the final select
+    ' (010's designer adds it to that select's WHERE, as 243's reports set it).
+    Friend Const NoSQL As Short = -1
     ' MITAREXReportColumns.FilterType (referral); 134 ReportFilterType.mmReportDateType.
     Friend Const FullDate As Byte = 2
     ' NGEPMCDB.DBMS (chart demographics); 170 DBMSList.

@@ -603,7 +603,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the task list report.
     ' ********************************************************************************
     Public Sub MMRptTasks()
-        modReportListings.MMRptTasks(sValue:=Nothing)
+        modReportListings.MMRptTasks(sValue:="Tasks")
 
     End Sub
 
@@ -3127,7 +3127,7 @@ Public Class MITAREXShared
     End Sub
 
     Public Sub MMRptTasks1() Implements INGEPMCShared.MMRptTasks
-        modReportListings.MMRptTasks(sValue:=Nothing)
+        modReportListings.MMRptTasks(sValue:="Tasks")
     End Sub
 
     Public Sub MMRptTaskTypeMst1() Implements INGEPMCShared.MMRptTaskTypeMst

@@ -83,7 +83,7 @@ Public Enum epmFilterTypes As Byte
     EncRatePrimaryPayers = 97
     SupervisingPhysicians = 98
     ProviderSpecialty = 99
-    TaskApprovalFilter = 100
+    ApproverFilter = 100
     ProviderLicence = 102
     RecalcMessageFilter = 103
     Diag1Subgrp = 104
@@ -91,11 +91,11 @@ Public Enum epmFilterTypes As Byte
     DiagnosisCategory = 106
     TasksSubgrp1 = 107
     TasksSubgrp2 = 108
+    TaskApprovalFilter = 109
     Diagnosis1Codes = 110
     Diagnosis2Codes = 111
     Diagnosis3Codes = 112
     MdaProviders = 114
-    ApproverFilter = 210
     AutoLetterClaimFilter = 211
     BrcAppealsEvent = 212
     BrcFollowupLetters = 73
