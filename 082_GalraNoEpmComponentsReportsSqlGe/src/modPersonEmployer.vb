@@ -124,6 +124,8 @@ Module modPersonEmployer
         ElseIf scopingLevel = 2 Then
             enterpriseLimit = "and p.practice_id = '" & gcMisc.PracticeID & "' "
         Else
+            ' The session's association, looked up as the person lookup does when none is known yet.
+            If gcMisc.AssociationID = vbNullString Then gcMisc.AssociationID = GetAssociationID()
             ' The nolock hint is added only on SQL Server. On other databases IIf yields Nothing,
             ' which concatenates as an empty string.
             enterpriseLimit = "inner join person_association_xref peax " & IIf(gcODBC.DBMS = DBMSList.SQLSERVER, "(nolock)", Nothing) & " " & " ON p.person_id = peax.person_id " & _

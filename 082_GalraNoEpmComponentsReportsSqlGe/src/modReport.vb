@@ -78,6 +78,28 @@ Module modReport
     End Function
 
     ''' <summary>
+    ''' The session practice's association (practice_assoc_xref: one row a practice), as the person lookup (094
+    ''' GetAssociationID) looks it up for the session when none is known yet; Nothing when the practice has none.
+    ''' </summary>
+    Public Function GetAssociationID() As String
+        Dim aArray(,) As String = Nothing
+        Dim iCol As Short
+        Dim lRowCount As Integer
+        Dim oTransType As New MITAREXTransType
+
+        With oTransType
+            .Init()
+            .Trans = "Select"
+            .Table = "practice_assoc_xref"
+            .Columns = "association_id"
+            .Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
+        End With
+        gcMisc.Process(gcODBC.DBLoadArray(oTransType, aArray, iCol, lRowCount, ""))
+        If lRowCount > 0 Then Return Trim(aArray(1, 1))
+        Return Nothing
+    End Function
+
+    ''' <summary>
     ''' Returns one UPDATE statement that sets poverty_pct and poverty_cat on strTmpTable rows for
     ''' today's date (as the financial reports' modReport builds it); it does not run it.
     ''' </summary>
