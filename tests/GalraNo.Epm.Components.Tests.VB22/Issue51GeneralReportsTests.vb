@@ -2,13 +2,16 @@ Imports GalraNo.Epm.MainApplication.Common
 Imports GalraNo.Epm.Shared
 
 ' General reports (082) from 129's listings through the filter screen (229) to the designer's rows (010), issue 51:
-' the person employers listing of a session whose association no person lookup has set yet.
+' the general statements listing narrowed by its statement date range and a rendering provider picked on its tab; the
+' person employers listing of a session whose association no person lookup has set yet.
 Public Class Issue51GeneralReportsTests
     Implements IDisposable
 
     Private Const Practice As String = "9451"
     Private Const Enterprise As String = "94501"
     Private Const Association As String = "a5555555-0000-0000-0000-000000009451"
+    Private Const Alpha As String = "a1111111-0000-0000-0000-000000009451"
+    Private Const Beta As String = "a2222222-0000-0000-0000-000000009451"
 
     Public Sub New()
         Clean()
@@ -20,7 +23,10 @@ Public Class Issue51GeneralReportsTests
         Exec("DELETE FROM employer_mstr WHERE employer_id = 'b1111111-0000-0000-0000-000000009451'")
         Exec("DELETE FROM person_association_xref WHERE person_id IN (SELECT person_id FROM person WHERE practice_id = @p0)", Practice)
         Exec("DELETE FROM practice_assoc_xref WHERE practice_id = @p0", Practice)
+        Exec("DELETE FROM charges WHERE practice_id = @p0", Practice)
+        Exec("DELETE FROM patient_encounter WHERE practice_id = @p0", Practice)
         Exec("DELETE FROM person WHERE practice_id = @p0", Practice)
+        Exec("DELETE FROM provider_mstr WHERE provider_id IN (@p0, @p1)", Alpha, Beta)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -34,6 +40,50 @@ Public Class Issue51GeneralReportsTests
         For i As Integer = 0 To CInt(columns.ListCount) - 1
             columns.Checked(i) = True
         Next
+    End Sub
+
+    ''' <summary>A patient with an encounter whose last statement went out that day and a charge on it by that provider.</summary>
+    Private Sub Statement(ByVal n As Integer, ByVal first As String, ByVal stmtDate As String, ByVal provider As String)
+        Dim person = "c" & New String(CChar(CStr(n)), 7) & "-0000-0000-0000-000000009451"
+        Dim encounter = "e" & New String(CChar(CStr(n)), 7) & "-0000-0000-0000-000000009451"
+        Exec("INSERT INTO person (enterprise_id, practice_id, person_id, person_nbr, last_name, first_name) VALUES (@p0, @p1, @p2, '9451', 'Payer', @p3)", Enterprise, Practice, New Guid(person), first)
+        Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, last_statement_date) VALUES (@p0, @p1, @p2, 'B', @p3, @p4)", New Guid(encounter), Practice, 94510 + n, New Guid(person), stmtDate)
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, '99213', 75, '2025-02-10', 'U')",
+             New Guid("f" & New String(CChar(CStr(n)), 7) & "-0000-0000-0000-000000009451"), Practice, New Guid(encounter), New Guid(person), New Guid(provider))
+    End Sub
+
+    ' General statements: Ann's statement of March 2025 on Dr Alpha's charge is listed; not Ben's of 2024 nor Cy's on
+    ' Dr Beta's charge.
+    <Fact>
+    Public Sub GeneralStatementsNarrowedByStatementDatesAndAPickedProvider()
+        Exec("INSERT INTO provider_mstr (provider_id, description, last_name, first_name, delete_ind) VALUES (@p0, 'Dr Alpha', 'Alpha', 'Al', 'N'), (@p1, 'Dr Beta', 'Beta', 'Bo', 'N')", Alpha, Beta)
+        Statement(1, "Ann", "20250305", Alpha)
+        Statement(2, "Ben", "20240305", Alpha)
+        Statement(3, "Cy", "20250310", Beta)
+        Dim report = RunReport(Sub() modReportListings.MMRptGeneralStatements(),
+                               Sub(filter)
+                                   AllColumns(filter)
+                                   Dim f As Object = filter
+                                   Dim cbo As Object = f.cboFilterDate(0S)
+                                   For j As Integer = 0 To CInt(cbo.ListCount) - 1
+                                       If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
+                                   Next
+                                   f.txtFilterStartDate(0S).CtlText = "01/01/2025"
+                                   f.txtFilterEndDate(0S).CtlText = "12/31/2025"
+                                   CObj(f.cmdDrill(0S)).PerformClick()
+                               End Sub,
+                               dialog:=Sub(search)
+                                           Dim items As Object = UiDriver.Find(Of Control)(search, "lstAvailable")
+                                           For i As Integer = 0 To CInt(items.ListCount) - 1
+                                               items.Selected(i) = (LCase(CStr(items.TextMatrix(i, 0))) = Alpha)
+                                           Next
+                                           CObj(UiDriver.Find(Of Control)(search, "cmdAdd")).PerformClick()
+                                           UiDriver.Find(Of Button)(search, "cmdOK").PerformClick()
+                                       End Sub)
+        Assert.Empty(report.Messages)
+        Assert.Equal({"Payer, Ann"}, report.Column("Name"))
+        Assert.Equal({"03/05/2025"}, report.Column("Stmt Dt"))
+        Assert.Equal({"99213"}, report.Column("Sv It"))
     End Sub
 
     ' Person employers from the menu (no person lookup opened yet): the session practice's association is looked up
