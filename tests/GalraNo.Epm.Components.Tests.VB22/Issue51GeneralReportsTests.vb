@@ -86,6 +86,20 @@ Public Class Issue51GeneralReportsTests
         Assert.Equal({"99213"}, report.Column("Sv It"))
     End Sub
 
+    ' General statements with no column ticked: the filter screen's own message, and no report.
+    <Fact>
+    Public Sub GeneralStatementsWithNoColumnGiveTheFilterScreensMessage()
+        Dim report = RunReport(Sub() modReportListings.MMRptGeneralStatements(),
+                               Sub(filter)
+                                   Dim columns As Object = UiDriver.Find(Of Control)(filter, "lstColumns")
+                                   For i As Integer = 0 To CInt(columns.ListCount) - 1
+                                       columns.Checked(i) = False
+                                   Next
+                               End Sub)
+        Assert.Equal({"There must be a minimum of 1 column in the report."}, report.Messages)
+        Assert.Null(report.Designer)
+    End Sub
+
     ' Person employers from the menu (no person lookup opened yet): the session practice's association is looked up
     ' and its people are listed with their employer (Ivy, of another association, is not).
     <Fact>
