@@ -2,7 +2,7 @@ Imports GalraNo.Epm.MainApplication.Common
 Imports GalraNo.Epm.Shared
 
 ' General reports (082) from 129's listings through the filter screen (229) to the designer's rows (010), issue 51:
-' the general statements listing narrowed by its statement date range and a rendering provider picked on its tab; the
+' the tasks listing as the menu calls it, narrowed by its due date range and a task type picked on its tab; the general statements listing narrowed by its statement date range and a rendering provider picked on its tab; the
 ' person employers listing of a session whose association no person lookup has set yet.
 Public Class Issue51GeneralReportsTests
     Implements IDisposable
@@ -12,6 +12,8 @@ Public Class Issue51GeneralReportsTests
     Private Const Association As String = "a5555555-0000-0000-0000-000000009451"
     Private Const Alpha As String = "a1111111-0000-0000-0000-000000009451"
     Private Const Beta As String = "a2222222-0000-0000-0000-000000009451"
+    Private Const CallBack As String = "71111111-0000-0000-0000-000000009451"
+    Private Const Review As String = "72222222-0000-0000-0000-000000009451"
 
     Public Sub New()
         Clean()
@@ -27,6 +29,9 @@ Public Class Issue51GeneralReportsTests
         Exec("DELETE FROM patient_encounter WHERE practice_id = @p0", Practice)
         Exec("DELETE FROM person WHERE practice_id = @p0", Practice)
         Exec("DELETE FROM provider_mstr WHERE provider_id IN (@p0, @p1)", Alpha, Beta)
+        Exec("DELETE FROM task_user_xref WHERE practice_id = @p0", Practice)
+        Exec("DELETE FROM task_mstr WHERE practice_id = @p0", Practice)
+        Exec("DELETE FROM task_type_mstr WHERE task_type_id IN (@p0, @p1)", CallBack, Review)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -40,6 +45,52 @@ Public Class Issue51GeneralReportsTests
         For i As Integer = 0 To CInt(columns.ListCount) - 1
             columns.Checked(i) = True
         Next
+    End Sub
+
+    ''' <summary>Sets the filter screen's first date filter to a custom range.</summary>
+    Private Shared Sub DateRange(ByVal filter As Form, ByVal from As String, ByVal [to] As String)
+        Dim f As Object = filter
+        Dim cbo As Object = f.cboFilterDate(0S)
+        For j As Integer = 0 To CInt(cbo.ListCount) - 1
+            If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
+        Next
+        f.txtFilterStartDate(0S).CtlText = from
+        f.txtFilterEndDate(0S).CtlText = [to]
+    End Sub
+
+    ''' <summary>In 144's report search, moves the item of that id alone to the chosen list and confirms.</summary>
+    Private Shared Sub Pick(ByVal search As Form, ByVal id As String)
+        Dim items As Object = UiDriver.Find(Of Control)(search, "lstAvailable")
+        Dim picked As Integer = -1
+        For i As Integer = 0 To CInt(items.ListCount) - 1
+            items.Selected(i) = False
+            If LCase(CStr(items.TextMatrix(i, 0))) = id Then picked = i
+        Next
+        items.Selected(picked) = True
+        CObj(UiDriver.Find(Of Control)(search, "cmdAdd")).PerformClick()
+        UiDriver.Find(Of Button)(search, "cmdOK").PerformClick()
+    End Sub
+
+    ' Tasks, as 129's menu entry calls it: the user's tasks due in 2025 of the type picked on the Task Type tab (Ann's
+    ' call back; not Ben's of 2024 nor Cy's review).
+    <Fact>
+    Public Sub TasksFromTheMenuNarrowedByDueDatesAndAPickedTaskType()
+        Exec("INSERT INTO task_type_mstr (task_type_id, description) VALUES (@p0, 'Call back'), (@p1, 'Review')", CallBack, Review)
+        For Each t In {New String() {"1", "Call Ann", "20250310", CallBack}, New String() {"2", "Call Ben", "20240310", CallBack}, New String() {"3", "Review Cy", "20250312", Review}}
+            Dim id = "d" & New String(t(0)(0), 7) & "-0000-0000-0000-000000009451"
+            Exec("INSERT INTO task_mstr (task_id, enterprise_id, practice_id, task_type_id, subject, due_date, start_date, task_source_type, delete_ind, created_by) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p5, 'HH', 'N', 9451)", id, Enterprise, Practice, t(3), t(1), t(2))
+            Exec("INSERT INTO task_user_xref (practice_id, task_id, user_id, task_recipient_ind) VALUES (@p0, @p1, 9451, 'Y')", Practice, id)
+        Next
+        Dim report = RunReport(Sub() CType(New MITAREXShared(), INGEPMCShared).MMRptTasks(),
+                               Sub(filter)
+                                   DateRange(filter, "01/01/2025", "12/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
+                               End Sub,
+                               dialog:=Sub(search) Pick(search, CallBack))
+        Assert.Empty(report.Messages)
+        Assert.Contains("Tasks", report.Header)
+        Assert.Equal({"Call back"}, report.Column("Type Desc"))
+        Assert.Equal({"03/10/2025"}, report.Column("Due Dt"))
     End Sub
 
     ''' <summary>A patient with an encounter whose last statement went out that day and a charge on it by that provider.</summary>
@@ -63,23 +114,10 @@ Public Class Issue51GeneralReportsTests
         Dim report = RunReport(Sub() modReportListings.MMRptGeneralStatements(),
                                Sub(filter)
                                    AllColumns(filter)
-                                   Dim f As Object = filter
-                                   Dim cbo As Object = f.cboFilterDate(0S)
-                                   For j As Integer = 0 To CInt(cbo.ListCount) - 1
-                                       If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
-                                   Next
-                                   f.txtFilterStartDate(0S).CtlText = "01/01/2025"
-                                   f.txtFilterEndDate(0S).CtlText = "12/31/2025"
-                                   CObj(f.cmdDrill(0S)).PerformClick()
+                                   DateRange(filter, "01/01/2025", "12/31/2025")
+                                   CObj(CObj(filter).cmdDrill(0S)).PerformClick()
                                End Sub,
-                               dialog:=Sub(search)
-                                           Dim items As Object = UiDriver.Find(Of Control)(search, "lstAvailable")
-                                           For i As Integer = 0 To CInt(items.ListCount) - 1
-                                               items.Selected(i) = (LCase(CStr(items.TextMatrix(i, 0))) = Alpha)
-                                           Next
-                                           CObj(UiDriver.Find(Of Control)(search, "cmdAdd")).PerformClick()
-                                           UiDriver.Find(Of Button)(search, "cmdOK").PerformClick()
-                                       End Sub)
+                               dialog:=Sub(search) Pick(search, Alpha))
         Assert.Empty(report.Messages)
         Assert.Equal({"Payer, Ann"}, report.Column("Name"))
         Assert.Equal({"03/05/2025"}, report.Column("Stmt Dt"))
