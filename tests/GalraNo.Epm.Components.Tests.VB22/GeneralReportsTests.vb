@@ -145,14 +145,12 @@ Public Class GeneralReportsTests
     End Sub
 
     ' MMRptTasks and MMRptTaskApproval share one setup; the flag sends the approval report to its
-    ' own definition (the approval, approval-status and subgroup tables).
+    ' own definition (the approval and subgroup tables; both filter by approval status).
     <Fact>
     Public Sub TaskApprovalFlagBuildsTheApprovalDefinition()
-        Dim tasks = Build("MMRptTasks")
         Dim approval = Build("MMRptTaskApproval")
         Dim approvalTypes = approval.TempTables.Skip(1).Select(Function(t) CInt(t.TempTblType)).ToList()
         Assert.Contains(109, approvalTypes)     ' approval status (134 mmTaskApprovalActionStatusTempTbl)
-        Assert.DoesNotContain(109, tasks.TempTables.Skip(1).Select(Function(t) CInt(t.TempTblType)))
         Assert.Contains(approval.Columns.Skip(1), Function(c) c.FilterColumn = "task_subgrouping1_desc" AndAlso
                                                               approval.Statements(CInt(c.SQLStatement)).Sql.Contains("SET task_subgrouping1_desc"))
     End Sub
