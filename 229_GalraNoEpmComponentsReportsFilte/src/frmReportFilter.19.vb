@@ -67,12 +67,13 @@ ErrHandler:
 		If lsCustomComparison = Nothing Or lsCustomComparison = 0 Then Exit Function
 
 		Select Case yType
-			Case 2 'Char
-				lsValue = mcODBC.DBFormat(CStr(cText.CtlText), TransTypeFormat.STRING_TYPE, False)
-				' An unfilled mask reads as underscores, so it counts as no value.
+			Case 2 'Date
+				lsValue = mcODBC.DBFormat(CStr(cText.CtlText), TransTypeFormat.DC_DATE, False)
+				' mm/dd/ccyy is stored as ccyymmdd (the designer compares and the restore reads that form);
+				' an unfilled mask gives eight underscores, so it counts as no value.
 				If lsValue = "________" Then lsValue = Nothing
-			Case 9 'Varchar
-				lsValue = mcODBC.DBFormat(CStr(cText.CtlText), Odbc.TransTypeFormat.STRING_TYPE, False)
+			Case 9 'Date-Time
+				lsValue = mcODBC.DBFormat(CStr(cText.CtlText), Odbc.TransTypeFormat.DC_DATE, False)
 				If lsValue = "________" Then lsValue = Nothing
 			Case 3 'Numeric
 				' Empty numeric entries become "0" rather than Nothing.
