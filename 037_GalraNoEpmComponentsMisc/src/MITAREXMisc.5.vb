@@ -209,13 +209,13 @@ PROC_ERR:
                     Dim sTagVariant As String
                     Dim iIndex As Integer
                     For iIndex = 0 To .ListCount - 1
-                        sTagVariant = StringParse(CStr(.Items(iIndex).TagVariant), vbTab, iSearchColumn, iSearchColumn)
+                        sTagVariant = StringParse(CStr(.Items.Item(iIndex).TagVariant), vbTab, iSearchColumn, iSearchColumn)
 
                         If (Not String.IsNullOrEmpty(sTagVariant) AndAlso CBool(sTagVariant.Trim.ToUpper = sMatch)) OrElse
-                        ((.Items(iIndex).Text IsNot Nothing) AndAlso CBool(.Items(iIndex).Text.Trim.ToUpper = sMatch)) Then
+                        ((.Items.Item(iIndex).Text IsNot Nothing) AndAlso CBool(.Items.Item(iIndex).Text.Trim.ToUpper = sMatch)) Then
                             'Set the data in the combo box
-                            If .MultiSelect AndAlso .Items(iIndex) IsNot Nothing Then
-                                .ListItems(iIndex).Selected = True
+                            If .MultiSelect AndAlso .Items.Item(iIndex) IsNot Nothing Then
+                                .ListItems.Item(iIndex).Selected = True
                                 iMatch = True
                                 Exit For
                             Else
@@ -224,10 +224,10 @@ PROC_ERR:
                                 Exit For
                             End If
                         Else
-                            If (.ListItems(iIndex).Text IsNot Nothing) AndAlso CBool(.ListItems(iIndex).Text.Trim.ToUpper = sMatch) Then
+                            If (.ListItems.Item(iIndex).Text IsNot Nothing) AndAlso CBool(.ListItems.Item(iIndex).Text.Trim.ToUpper = sMatch) Then
                                 'Set the data in the combo box
-                                If .MultiSelect AndAlso .ListItems(iIndex) IsNot Nothing Then
-                                    .ListItems(iIndex).Selected = True
+                                If .MultiSelect AndAlso .ListItems.Item(iIndex) IsNot Nothing Then
+                                    .ListItems.Item(iIndex).Selected = True
                                     iMatch = True
                                     Exit For
                                 Else
