@@ -158,7 +158,7 @@ Friend Module modLineItemTransSql
             "location_subgrouping1_desc varchar(100) null, location_subgrouping2_desc varchar(100) null, post_date datetime null, post_ind char(1) null, closing_date datetime null, " &
             "override_closing_date datetime null, batch_date datetime null, batch_nbr char(4) null, batch_description varchar(80) null, ent_batch_nbr char(4) null, ent_batch_date datetime null, " &
             "trans_batch_category_id uniqueidentifier null, trans_batch_category varchar(100) null, tracking_desc_40 varchar(80) null, transaction_notes varchar(8000) null, " &
-            "person_id uniqueidentifier null, name varchar(150) null, person_nbr char(12) null, address_line_1 varchar(55) null, address_line_2 varchar(55) null, city varchar(35) null, " &
+            "person_id uniqueidentifier null, guar_id uniqueidentifier null, name varchar(150) null, person_nbr char(12) null, address_line_1 varchar(55) null, address_line_2 varchar(55) null, city varchar(35) null, " &
             "state char(3) null, zip char(9) null, country_id uniqueidentifier null, county_id uniqueidentifier null, county_desc varchar(100) null, sex char(1) null, sex_desc varchar(30) null, " &
             "date_of_birth char(8) null, patient_age char(8) null, patient_age_unformatted integer null, patient_age_in_months integer null, patient_age_dos_unformatted integer null, " &
             "patient_age_in_months_on_dos integer null, med_rec_nbr char(12) null, insured_person_id uniqueidentifier null, insured_last_name varchar(60) null, " &
@@ -224,19 +224,21 @@ Friend Module modLineItemTransSql
             gcODBC.CreateTempTableOnCommitPreserveRows()
 
         '2 to 5. The payments' line items: posted (2 with a payer, 3 without) and unposted (4 with a payer,
-        ' 5 without); the filter fields add their conditions to these four.
+        ' 5 without), with the encounter's guarantor (whose household the poverty step, 103, reads); the filter
+        ' fields add their conditions to these four.
         Dim sCols As String = "practice_id, trans_id, charge_id, source_id, source_type, post_date, post_ind, closing_date, override_closing_date, batch_date, batch_nbr, " &
             "tracking_desc_40, transaction_notes, person_id, insured_person_id, approved_amt, allowed_amt, tran_date, tran_code_id, source, " & sAmtCol & ", trans_status, reason_codes, " &
             "deductible_amt, create_timestamp, created_by, modify_timestamp, modified_by, charge_amt, begin_date_of_service, cpt4_code_id, service_item_lib_id, service_item_id, " &
             "cob1_amt, cob2_amt, cob3_amt, pat_amt, unit_price, quantity, icd9cm_code_id, icd9cm_code_id_2, icd9cm_code_id_3, icd9cm_code_id_4, icd9cm_code_desc, icd9cm_code_desc_2, " &
             "icd9cm_code_desc_3, icd9cm_code_desc_4, invoice_desc_1, invoice_desc_2, ch_notes, revenue_description, value_code, occur_code, outsource_ind, outsource_date, " &
-            "outsource_agency_id, location_id, rendering_provider_id, midlevel_id, chg_referring_id, place_of_service, batch_description, ent_batch_nbr, ent_batch_date, trans_batch_category_id"
+            "outsource_agency_id, location_id, rendering_provider_id, midlevel_id, chg_referring_id, place_of_service, batch_description, ent_batch_nbr, ent_batch_date, trans_batch_category_id, guar_id"
         Dim sSelect As String = "SELECT td.practice_id, td.trans_id, td.charge_id, td.source_id, td.source_type, t.post_date, td.post_ind, t.closing_date, t.override_closing_date, t.batch_date, t.batch_nbr, " &
             "t.tracking_desc_40, t.transaction_notes, t.person_id, t.insured_person_id, t.approved_amt, td.allowed_amt, t.tran_date, t.tran_code_id, t.source, " & IIf(sAmtExpr = "", "td." & sAmtCol, sAmtExpr).ToString() & ", td.trans_status, td.reason_codes_display_only, " &
             "td.deduct_amt, t.create_timestamp, t.created_by, t.modify_timestamp, t.modified_by, c.amt, c.begin_date_of_service, c.cpt4_code_id, c.service_item_lib_id, c.service_item_id, " &
             "c.cob1_amt, c.cob2_amt, c.cob3_amt, c.pat_amt, c.unit_price, c.quantity, c.icd9cm_code_id, c.icd9cm_code_id_2, c.icd9cm_code_id_3, c.icd9cm_code_id_4, c.icd9cm_code_desc, c.icd9cm_code_desc_2, " &
             "c.icd9cm_code_desc_3, c.icd9cm_code_desc_4, c.invoice_desc_1, c.invoice_desc_2, c.note, c.revenue_description, c.value_code, c.occur_code, c.outsource_ind, c.outsource_date, " &
-            "c.outsource_agency_id, c.location_id, c.rendering_id, c.midlevel_id, c.referring_id, c.place_of_service, b.description, b.ent_batch_nbr, b.ent_batch_date, b.trans_batch_category_id"
+            "c.outsource_agency_id, c.location_id, c.rendering_id, c.midlevel_id, c.referring_id, c.place_of_service, b.description, b.ent_batch_nbr, b.ent_batch_date, b.trans_batch_category_id, " &
+            "(SELECT pg.guar_id FROM patient_encounter pg WHERE td.source_type = 'V' and pg.enc_id = td.source_id)"
         Dim sFrom As String = " FROM trans_detail td JOIN transactions t ON td.trans_id = t.trans_id " &
             "LEFT OUTER JOIN charges c ON td.charge_id = c.charge_id " &
             "LEFT OUTER JOIN batches b ON t.batch_nbr = b.batch_nbr and t.batch_date = b.batch_date and t.practice_id = b.practice_id "

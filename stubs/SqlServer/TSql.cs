@@ -736,6 +736,18 @@ namespace SqlServer
                     SelfJoin(t, a, set, from, where, t[tbl].Text, named ? t[x].Text : t[tbl].Text);
                     return;
                 }
+                int self = TargetInFrom(t, from, end, alias);
+                if (self >= 0)
+                {
+                    // The target by its name further on in the FROM (after a comma or a JOIN), as SQL Server takes it:
+                    // that row of the FROM is the row updated.
+                    int y = Next(t, self + 1);
+                    if (y >= 0 && y < end && t[y].Is("AS"))
+                        y = Next(t, y + 1);
+                    bool own = y >= 0 && y < end && (t[y].Kind == K.Word || t[y].Kind == K.QIdent) && !s_JoinWords.Contains(t[y].Text);
+                    SelfJoin(t, a, set, from, where, t[self].Text, own ? t[y].Text : t[self].Text);
+                    return;
+                }
                 // The FROM names other tables: the target keeps its place, and SET's columns lose its name.
                 SetColumnsLose(t, set, from, alias);
                 return;
@@ -774,6 +786,25 @@ namespace SqlServer
                 tail = whereText.Length > 0 ? " WHERE " + whereText : string.Empty;
             t.Clear();
             t.AddRange(Tokenize(head + tail));
+        }
+
+        /// <summary>The place of the target's name as a table of the FROM (between <paramref name="from"/> and
+        /// <paramref name="end"/>, after a comma or a JOIN, outside parentheses), or -1.</summary>
+        private static int TargetInFrom(List<Tok> t, int from, int end, string name)
+        {
+            int depth = 0;
+            for (int i = from + 1; i < end; i++)
+            {
+                if (t[i].Kind == K.LParen) depth++;
+                else if (t[i].Kind == K.RParen) depth--;
+                else if (depth == 0 && (t[i].Kind == K.Word || t[i].Kind == K.QIdent) && string.Equals(t[i].Text.Trim('"'), name, StringComparison.OrdinalIgnoreCase))
+                {
+                    int before = Prev(t, i - 1), after = Next(t, i + 1);
+                    if ((t[before].Kind == K.Comma || t[before].Is("JOIN")) && (after < 0 || t[after].Kind != K.Dot))
+                        return i;
+                }
+            }
+            return -1;
         }
 
         private static readonly HashSet<string> s_JoinWords = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
