@@ -170,7 +170,7 @@ Partial Public Class NGEPMCDBADO
             Case TransTypeFormat.mmFormatFullName, TransTypeFormat.mmFormatFirstLastName, TransTypeFormat.mmFormatFullNameLFM,
                  TransTypeFormat.mmFormatStateCityZipOriginal
                 Return 3
-            Case TransTypeFormat.mmFormatLastFirstName, TransTypeFormat.mmFormatPhoneWExt, TransTypeFormat.mmFormatZipCountry, TransTypeFormat.mmFormatDateTimeDateTimeTZ, TransTypeFormat.mmFormatDateTimeDateTime2TZ,
+            Case TransTypeFormat.mmFormatLastFirstName, TransTypeFormat.mmFormatPhoneWExt, TransTypeFormat.mmFormatAddress1Address2, TransTypeFormat.mmFormatZipCountry, TransTypeFormat.mmFormatDateTimeDateTimeTZ, TransTypeFormat.mmFormatDateTimeDateTime2TZ,
                  TransTypeFormat.mmFormatDateTimeTimeTZ, TransTypeFormat.mmFormatDateTimeDateTimeSSTZ, TransTypeFormat.mmFormatDateTimeDateTime2SSTZ,
                  TransTypeFormat.mmFormatTimeChar4TZ, TransTypeFormat.mmFormatDateTimeShortDateTimeTZ, TransTypeFormat.mmFormatDateTimeShortDateTZ,
                  TransTypeFormat.mmFormatDateTimeShortDateMMDDYYTZ
@@ -238,6 +238,8 @@ Partial Public Class NGEPMCDBADO
                     If asRow(iCol).EndsWith(",") Then asRow(iCol) = Trim(asRow(iCol).TrimEnd(","c))
                 Case TransTypeFormat.mmFormatPhoneWExt
                     asRow(iCol) = If(asPart(1) = String.Empty, asPart(0), asPart(0) & " x" & asPart(1))
+                Case TransTypeFormat.mmFormatAddress1Address2
+                    asRow(iCol) = Join({asPart(0), asPart(1)}.Where(Function(x) x <> String.Empty).ToArray(), ", ")
                 Case TransTypeFormat.mmFormatFullAddressCountry
                     asRow(iCol) = Join({asPart(0), asPart(1), Trim(asPart(2) & ", " & Trim(asPart(3) & " " & asPart(4))).Trim(","c, " "c)}.Where(Function(x) x <> String.Empty).ToArray(), ", ")
                 Case Else
