@@ -341,10 +341,10 @@ namespace GalraNo.NextMD.Messages
         }
 
         /// <summary>
-        /// Version attributes add a plugin entry each; a class without them is its own entry for
-        /// every client version.
+        /// The handler of one of the class's message types (typeId); version attributes add a plugin
+        /// entry each; a class without them is its own entry for every client version.
         /// </summary>
-        public MessageHandler(Type t, string assemblyName, MessageHandlerDictionary parent)
+        public MessageHandler(Type t, string assemblyName, MessageHandlerDictionary parent, string typeId)
         {
             this.m_DLLName = assemblyName;
             this.m_ClassName = t.Name;
@@ -354,7 +354,7 @@ namespace GalraNo.NextMD.Messages
             // Get information from the attributes
             foreach (object attr in t.GetCustomAttributes(true))
             {
-                if (attr is MessageProcessorClassAttribute)
+                if (attr is MessageProcessorClassAttribute && ((MessageProcessorClassAttribute)attr).MessageTypeId == typeId)
                 {
                     this.m_TypeID = ((MessageProcessorClassAttribute)attr).MessageTypeId;
                     this.m_TypeGUID = UtilityFunctions.ReplaceGuidChars(((MessageProcessorClassAttribute)attr).TypeGuid);
@@ -748,14 +748,18 @@ namespace GalraNo.NextMD.Messages
                     Type calcType = t.GetInterface("iMessageProcessor");
                     if (calcType != null)
                     {
-                        MessageHandler handler = new MessageHandler(t, assemblyName, this);
-
-
-                        // Classes without a message type id are skipped even if they implement
-                        // iMessageProcessor.
-                        if (!string.IsNullOrEmpty(handler.TypeID))
+                        // One handler for each message type the class serves.
+                        foreach (MessageProcessorClassAttribute attr in t.GetCustomAttributes(typeof(MessageProcessorClassAttribute), true))
                         {
-                            this.m_TempDictionary.Add(handler.ID, handler);
+                            MessageHandler handler = new MessageHandler(t, assemblyName, this, attr.MessageTypeId);
+
+
+                            // Classes without a message type id are skipped even if they implement
+                            // iMessageProcessor.
+                            if (!string.IsNullOrEmpty(handler.TypeID))
+                            {
+                                this.m_TempDictionary.Add(handler.ID, handler);
+                            }
                         }
                     }
                 }
