@@ -43,6 +43,19 @@ namespace GalraNo.GaldaRel.Communications
         public RoutingListsCollection RoutingLists { get; set; }
 
         public MsgSubCategoriesCollection SubCategories { get; set; }
+
+        /// <summary>Saves every part it carries (the whole setup, as the screens mark it): the sub-categories, the online identities and the routing lists.</summary>
+        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            bool ok = true;
+            foreach (MsgSubCategory subCategory in SubCategories ?? new MsgSubCategoriesCollection())
+                ok &= subCategory.Save(cdb, currentUser);
+            foreach (OnlineIdentity identity in OnlineIdentities ?? new OnlineIdentitiesCollection())
+                ok &= identity.Save(cdb, currentUser);
+            foreach (RoutingList list in RoutingLists ?? new RoutingListsCollection())
+                ok &= list.Save(cdb, currentUser);
+            return ok;
+        }
     }
 }
 

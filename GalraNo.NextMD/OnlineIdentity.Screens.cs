@@ -5,7 +5,14 @@ namespace GalraNo.GaldaRel.Communications
     // What the routing screens set on an online identity besides: its message category and sub-category.
     public partial class OnlineIdentity
     {
-        public MessageCategories Category { get; set; }
+        /// <summary>The identity's message category (MessageCategory, column message_category, under the screens' name).</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public MessageCategories Category
+        {
+            get { return MessageCategory; }
+            set { MessageCategory = value; }
+        }
+
         public string MsgSubCategoryId { get; set; }
 
         /// <summary>A copy of the identity.</summary>

@@ -330,6 +330,26 @@ namespace GalraNo.GaldaRel.Contracts
         public string InstructionText { get; set; }
 
         public bool NoReply { get; set; }
+
+        /// <summary>The columns a routing node is stored with (the routing rules' and the online profiles' tables).</summary>
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@parent_id", ParentId ?? string.Empty));
+            parms.Add(new SmartParam("@node_type", (int)NodeType));
+            parms.Add(new SmartParam("@node_object_id", NodeObjectId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@practice_id", PracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@description", Description ?? string.Empty));
+            parms.Add(new SmartParam("@message_category", (int)MessageCategory));
+            parms.Add(new SmartParam("@is_realtime", (int)IsRealtime));
+            parms.Add(new SmartParam("@appointment_request_type", (int)AppointmentRequestType));
+            parms.Add(new SmartParam("@available_to_enrolled_patients", AvailableToEnrolledPatients ? 1 : 0));
+            parms.Add(new SmartParam("@available_to_new_enrollment", AvailableToNewEnrollment ? 1 : 0));
+            parms.Add(new SmartParam("@instruction_text", InstructionText ?? string.Empty));
+            parms.Add(new SmartParam("@no_reply", NoReply ? 1 : 0));
+            return parms.ToArray();
+        }
     }
 
     /// <summary>A person's preferred routing for a kind of request.</summary>

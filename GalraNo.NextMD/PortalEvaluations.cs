@@ -112,25 +112,6 @@ namespace GalraNo.GaldaRel.Communications
                 "available_to_enrolled_patients = @available_to_enrolled_patients, available_to_new_enrollment = @available_to_new_enrollment, instruction_text = @instruction_text, " +
                 "no_reply = @no_reply, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
         }
-
-        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
-        {
-            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
-            parms.Add(new SmartParam("@parent_id", ParentId ?? string.Empty));
-            parms.Add(new SmartParam("@node_type", (int)NodeType));
-            parms.Add(new SmartParam("@node_object_id", NodeObjectId ?? string.Empty));
-            parms.Add(new SmartParam("@nx_practice_id", NxPracticeId ?? string.Empty));
-            parms.Add(new SmartParam("@practice_id", PracticeId ?? string.Empty));
-            parms.Add(new SmartParam("@description", Description ?? string.Empty));
-            parms.Add(new SmartParam("@message_category", (int)MessageCategory));
-            parms.Add(new SmartParam("@is_realtime", (int)IsRealtime));
-            parms.Add(new SmartParam("@appointment_request_type", (int)AppointmentRequestType));
-            parms.Add(new SmartParam("@available_to_enrolled_patients", AvailableToEnrolledPatients ? 1 : 0));
-            parms.Add(new SmartParam("@available_to_new_enrollment", AvailableToNewEnrollment ? 1 : 0));
-            parms.Add(new SmartParam("@instruction_text", InstructionText ?? string.Empty));
-            parms.Add(new SmartParam("@no_reply", NoReply ? 1 : 0));
-            return parms.ToArray();
-        }
     }
 
     /// <summary>The routing tree of a practice for one message category: its nodes, not deleted.</summary>
@@ -157,6 +138,34 @@ namespace GalraNo.GaldaRel.Communications
         public OnlineIdentity(IDataReader reader)
             : base(reader)
         { }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM nx_online_profile WHERE row_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO nx_online_profile (row_id, name, parent_id, node_type, node_object_id, nx_practice_id, practice_id, description, message_category, is_realtime, " +
+                "appointment_request_type, available_to_enrolled_patients, available_to_new_enrollment, instruction_text, no_reply, msg_sub_category_id, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @parent_id, @node_type, @node_object_id, @nx_practice_id, @practice_id, @description, @message_category, @is_realtime, " +
+                "@appointment_request_type, @available_to_enrolled_patients, @available_to_new_enrollment, @instruction_text, @no_reply, @msg_sub_category_id, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE nx_online_profile SET name = @Name, parent_id = @parent_id, node_type = @node_type, node_object_id = @node_object_id, nx_practice_id = @nx_practice_id, " +
+                "practice_id = @practice_id, description = @description, message_category = @message_category, is_realtime = @is_realtime, appointment_request_type = @appointment_request_type, " +
+                "available_to_enrolled_patients = @available_to_enrolled_patients, available_to_new_enrollment = @available_to_new_enrollment, instruction_text = @instruction_text, " +
+                "no_reply = @no_reply, msg_sub_category_id = @msg_sub_category_id, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@msg_sub_category_id", MsgSubCategoryId ?? string.Empty));
+            return parms.ToArray();
+        }
     }
 
     /// <summary>The online identities of a practice for one message category, not deleted.</summary>

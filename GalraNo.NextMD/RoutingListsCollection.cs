@@ -16,12 +16,12 @@ namespace GalraNo.GaldaRel.Communications
         public RoutingListsCollection() { }
 
         public RoutingListsCollection(ClientDatabaseConnection cdb, string nxPracticeId, MessageCategories category)
-            : base(cdb, "SELECT * FROM routing_list WHERE nx_practice_id = @nx_practice_id AND message_category = @message_category AND delete_ind = 'N'",
+            : base(cdb, "SELECT * FROM nx_routing_list WHERE nx_practice_id = @nx_practice_id AND message_category = @message_category AND delete_ind = 'N'",
                 new SmartParam("@nx_practice_id", nxPracticeId), new SmartParam("@message_category", (int)category))
         {
             foreach (RoutingList list in this)
             {
-                using (IDataReader reader = cdb.Query("SELECT principal_id, principal_type, principal_name FROM routing_list_member WHERE routing_list_id = @routing_list_id",
+                using (IDataReader reader = cdb.Query("SELECT principal_id, principal_type, principal_name FROM nx_routing_list_member WHERE routing_list_id = @routing_list_id",
                     CommandBehavior.Default, new SmartParam("@routing_list_id", list.Id)))
                 {
                     while (reader.Read())
