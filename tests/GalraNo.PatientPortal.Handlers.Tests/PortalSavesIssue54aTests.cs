@@ -119,7 +119,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
             yield return new object[] { "APT_REQ", true, new GalraNo.GaldaRel.Appointments.GaldaRelAppointmentRequest { Id = Row, NxPracticeId = Practice, PatientId = Person,
                 RequestText = "PA54A: a morning visit", RequestedTimeframe = GalraNo.GaldaRel.Appointments.AppointmentTimeframes.ThisWeek },
                 "SELECT nx_practice_id || patient_id || request_text FROM nx_appointment_request WHERE row_id = @id", Practice + Person + "PA54A: a morning visit" };
-            // The renewal handler carries two codes; the framework registers it under its last, the response (MED-RNW-RE).
+            // The renewal handler carries two codes; here, the response (MED-RNW-RE).
             yield return new object[] { "MED-RNW-RE", false, new GalraNo.GaldaRel.Medications.MedicationRenewalTransaction { Id = Row, NXPracticeGUID = Practice, NXPatientId = Person,
                 AltPharmacyId = "5A54A000-0000-4000-8000-0000000000E2",
                 Items = { new GalraNo.GaldaRel.Medications.MedicationRenewalItem { Id = "5A54A000-0000-4000-8000-0000000000A3", MedicationName = "PA54A amoxicillin" } } },
