@@ -601,7 +601,9 @@ ErrorHandler:
         maiSpreadCols = New Short(1) {}
 	End Sub
 	
-	Private Sub frmRptDesigner_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+	' Handles Closed: Mono disposes a closed MDI child from its Closed event, which drops the FormClosed handlers
+	' unrun, and the designer stayed registered (the listing then refused a second run) with its work tables left.
+	Private Sub frmRptDesigner_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Closed
 		If Not Cursor.Current.Equals(Cursors.Default) Then
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 		End If
