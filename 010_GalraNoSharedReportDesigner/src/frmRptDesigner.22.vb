@@ -589,7 +589,7 @@ ErrorHandler:
         If mcRptProps.ReportTypeID = vbNullString Then GoTo Cleanup
         If mcRptProps.ReportID = vbNullString Then GoTo Cleanup
 
-        dtRunDate = CDate(mcODBC.DBFormat(mcODBC.DBGetDateTime("FULL"), TransTypeFormat.NGCONVDATETIMEMIL, True) & "M")
+        dtRunDate = CDate(mcODBC.DBFormat(mcODBC.DBGetDateTime("FULL"), CType(42, TransTypeFormat), True) & "M")
 
         With oTrans
             .Init()

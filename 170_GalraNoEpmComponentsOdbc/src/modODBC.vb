@@ -1021,7 +1021,7 @@ Module modODBC
                     DBFormatConvertTime(sTemp, sItem)
                 End If
 
-            Case TransTypeFormat.mmFormatDateTimeFullChar4, TransTypeFormat.mmFormatDateTimeDateTimeTZ
+            Case TransTypeFormat.mmFormatDateTimeFullChar4, TransTypeFormat.mmFormatDateTimeDateTimeTZ, TransTypeFormat.mmFormatDateTimeDateTime
                 If bSwitch Then
                     sTemp2 = sTemp
                     sTemp = Trim(Mid(sTemp, 12, 2) & Mid(sTemp, 15, 2) & Mid(sTemp, 18, 2))
