@@ -1,8 +1,6 @@
-' Members of the practice preferences form that its other files call and none holds: the form's
-' designer code (InitializeComponent, which creates and lays out its controls) and its database
-' steps (SQL, by mode: 2 to 41, the three load steps below and the payer-specific audit step).
-' No file of the part gives them, so the form cannot be built or loaded: both say so. The letter
-' filter the letter combos use is written from its caller.
+' Members of the practice preferences form that its other files call and none holds: its database
+' steps (SQL, by mode: 2 to 41, the three load steps below and the payer-specific audit step),
+' which say so. The letter filter the letter combos use is written from its caller.
 Imports GalraNo.Shared.Letters
 
 Partial Friend Class frmPracticePrefs
@@ -13,10 +11,6 @@ Partial Friend Class frmPracticePrefs
         qSQLSetPrefMedNecPeriod = 17
         qSQLPenPeopleProviders = 40
     End Enum
-
-    Private Sub InitializeComponent()
-        Throw New NotSupportedException("The practice preferences form's designer code (InitializeComponent) is not in the part's files.")
-    End Sub
 
     ''' <summary>
     ''' The letters offered in the letter preference combos: those not deleted (delete_ind 'N' or
