@@ -20,8 +20,196 @@ Partial Friend Class frmPracticePrefs
         Return oLetter.DeleteIndicator = "N" OrElse String.IsNullOrEmpty(oLetter.DeleteIndicator)
     End Function
 
+    ' The general page's practice_misc columns (and the electronic billing page's, which no tab
+    ' switch loads either): load step 16 reads them into these controls, save step 15 writes them
+    ' back. Slot n of the controls goes with column n.
+    Private Const GeneralMiscColumns As String = "req_dob_sex_for_guarantor, custom_statusbar_text, medical_necessity_state, " _
+        & "logout_minutes, minimize_seconds, exclude_ssn, exclude_ssn_all_ind, bal_adj_ind, check_dupe_payer_ind, " _
+        & "force_exist_payer_ind, disp_l4ssn_on_pl_ind, disp_contact_pref_ind, cm_allow_pyr_edit_ind, enable_case_man_ind, " _
+        & "ssn_allow_alphanum_ind, outsource_ind, pwd_prompt_restore_ind, batch_group_ind, elig_ref_ind, auto_close_ind, " _
+        & "lbs_dup_chk_ind, ss_dup_chk_ind, suf_pre_fixes_ind, eligref_send_sec_ter_ins_ind, " _
+        & "ub_typeofbill_pos1, ub_typeofbill_pos2, ub_typeofbill_pos3, ub_admission_source, bill_enc_diags_ind"
+
+    Private Function GeneralMiscControls() As Object()
+        Return New Object() {Nothing, chkRequireDobSexForGuar, txtCustomStatusBarText, cboMedNecState,
+            spnData(0), spnData(14), txtExcludeSSN, chkExcludeSSNAll, chkBalAdj, chkDupePayer,
+            chkForceExistingPayer, chkDispLst4SSNChrs, chkDispContactPref, chkCaseManAllowPayerEdit, chkEnableCaseMan,
+            chkSSNAllowAlphaNum, chkOutsource, chkPWDMinSession, chkBatchGroups, chkEligRef, chkAutoClosing,
+            chkLBSDup, chkSSNDup, chkSuffPrefixes, chkEligSecTer,
+            cboFacilityType, cboBillClassification, txtBillFrequency, cboSourceAdmission, chkBillEncDiags}
+    End Function
+
+    ' The code lists of the combos among them, by slot.
+    Private Sub SetGeneralCodeLists()
+        mcTrans.CodeListFile(3) = "CT:state"
+        mcTrans.CodeListFile(25) = "CT:ub92_facility_type"
+        mcTrans.CodeListFile(26) = "CT:ub92_bill_class"
+        mcTrans.CodeListFile(28) = "CT:source_of_admission"
+    End Sub
+
+    Private Const GeneralDefaultsColumns As String = "def_area_code, def_excl_expired_pat_ind, def_city_search_ind"
+
+    Private Function GeneralDefaultsControls() As Object()
+        Return New Object() {Nothing, txtDefAreaCode, chkDefaultExpiredPatients, chkCitySearchInd}
+    End Function
+
+    ' The statements page's columns as LoadStateInfo reads them (practice_defaults, practice_forms
+    ' and practice_misc), for its save step 4.
+    Private Const StmtDefaultsColumns As String = "def_stmt_info, def_stmt_msg, def_stmt_body"
+    Private Const StmtFormsColumns As String = "stmt_min_amt, stmt_aging_type, stmt_except_ind, stmt_credit_bal_ind, ins_force_stmt_ind, " _
+        & "stmt_gridline_ind, stmt_show_visit_nbr_ind, stmt_exclude_last_payment_ind, stmt_show_practice_phone_ind, " _
+        & "stmt_exclude_zerobal_enc_ind, stmt_exclude_void_charge_ind, stmt_days_between_existing, stmt_days_between_new, " _
+        & "stmt_remit_phone_ind, stmt_prefix_prac_ind, stmt_outsource_ind, stmt_force_update_date_ind, stmt_count_min_dol_amt, " _
+        & "stmt_count_min_perc_amt, stmt_order_by_name_ind, stmt_edi_upload_ind, stmt_show_full_name_ind, stmt_min_to_amt, stmt_suppress_ssn_ind"
+    Private Const StmtFormsVarColumns As String = "stmt_break_type, stmt_min_amt_ind, stmt_pat_only_ind, stmt_update_dates_ind, stmt_sort_order, stmt_type"
+    Private Const StmtMiscColumns As String = "dunning_mstr_id, remit_to"
+
+    ''' <summary>
+    ''' Writes one practice table's columns from the controls (slot n for column n) and the
+    ''' VarColumns from asVars (1-based): an update of the practice's row, or an insert of it when
+    ''' the practice has none.
+    ''' </summary>
+    Private Function SavePracticeRow(ByVal sTable As String, ByVal sColumns As String, ByVal oControls() As Object, Optional ByVal sVarColumns As String = "", Optional ByVal asVars() As String = Nothing) As Short
+        Dim iRet As Short
+        Dim i As Integer
+        With mcTrans
+            .Init()
+            .Trans = "update"
+            .Table = sTable
+            .Columns = sColumns
+            If sVarColumns <> "" Then
+                .VarColumns = sVarColumns
+                For i = 1 To UBound(asVars)
+                    .Vars(i) = asVars(i)
+                Next i
+            End If
+            .Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
+        End With
+        iRet = gcMisc.Process(gcOdbc.DBTransSingle(oControls, mcTrans, Nothing))
+        If mcTrans.Rows = 0 Then
+            With mcTrans
+                .Init()
+                .Trans = "insert"
+                .Table = sTable
+                .Columns = sColumns
+                .VarColumns = "practice_id" & If(sVarColumns <> "", ", " & sVarColumns, "")
+                .Vars(1) = gcMisc.PracticeID
+                If sVarColumns <> "" Then
+                    For i = 1 To UBound(asVars)
+                        .Vars(i + 1) = asVars(i)
+                    Next i
+                End If
+            End With
+            iRet = gcMisc.Process(gcOdbc.DBTransSingle(oControls, mcTrans, Nothing))
+        End If
+        Return iRet
+    End Function
+
+    ''' <summary>
+    ''' The form's database steps, by mode: the loads that the form's load and tab switch call and
+    ''' the saves that OK calls for each dirty page (and 15 and 29 on every save).
+    ''' </summary>
     Private Sub SQL(ByVal iMode As Integer)
-        Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
+        Dim iRet As Short
+        Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
+
+        Select Case iMode
+            Case 4, 15, 16, 17, 29, 40
+            Case Else
+                Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
+        End Select
+
+        On Error GoTo LocalError
+
+        Select Case iMode
+            Case 4
+                ' Statements page: what LoadStateInfo reads, written back.
+                SavePracticeRow("practice_defaults", StmtDefaultsColumns, New Object() {Nothing, txtStateUD1, txtStateUD2, txtStateUD3})
+                txtStmtCountPercent.Text = Replace(txtStmtCountPercent.Text, "%", "")
+                SavePracticeRow("practice_forms", StmtFormsColumns,
+                    New Object() {Nothing, txtMinAmt, cboStmtAging, chkState(6), chkState(5), chkForceStmtInd,
+                        chkState(8), chkShowVisitNumber, chkShowLastStatement, chkShowPhoneNumber,
+                        chkExcludeZeroEncounter, chkVoidCharge, spnData(12), spnData(13),
+                        chkStmtRemitPhone, chkPrefixPrac, chkState(2), chkState(1), txtStmtCountDollar,
+                        txtStmtCountPercent, chkState(10), chkState(11), chkState(12), txtMaxAmt, chkSuppressSSN},
+                    StmtFormsVarColumns,
+                    New String() {Nothing, If(optBreak(1).Checked, "P", ""),
+                        If(chkState(0).CheckState = CheckState.Unchecked, "N", "Y"),
+                        If(optBal(1).Checked, "N", "Y"),
+                        If(chkState(3).CheckState = CheckState.Unchecked, "N", "Y"),
+                        CStr(cboSort.ListIndex),
+                        If(chkState(7).CheckState = CheckState.Checked, "B", "")})
+                txtStmtCountPercent.Text = txtStmtCountPercent.Text & "%"
+                SavePracticeRow("practice_misc", StmtMiscColumns, New Object() {Nothing, cboDngMsgMstr, cboPrintOne})
+                mabTabDirty(3) = False
+
+            Case 15
+                ' General and electronic billing pages: saved.
+                SavePracticeRow("practice_misc", GeneralMiscColumns, GeneralMiscControls())
+                SavePracticeRow("practice_defaults", GeneralDefaultsColumns, GeneralDefaultsControls())
+                SavePracticeRow("practice_ud", "ud_practice_payer1", New Object() {Nothing, txtPayerU1})
+                mabTabDirty(0) = False
+                mabTabDirty(20) = False
+
+            Case 16
+                ' General and electronic billing pages: their combos' code lists, then their values.
+                moTrans = GeneralMiscControls()
+                With mcTrans
+                    .Init()
+                    .Trans = "select"
+                    .Table = "practice_misc"
+                    .Columns = GeneralMiscColumns
+                    .Where = sWhere
+                End With
+                SetGeneralCodeLists()
+                iRet = gcMisc.Process(gcOdbc.DBSetMaxLengths(moTrans, mcTrans, Nothing))
+                With mcTrans
+                    .Init()
+                    .Trans = "select"
+                    .Table = "practice_misc"
+                    .Columns = GeneralMiscColumns
+                    .Where = sWhere
+                End With
+                iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
+                moTrans = GeneralDefaultsControls()
+                With mcTrans
+                    .Init()
+                    .Trans = "select"
+                    .Table = "practice_defaults"
+                    .Columns = GeneralDefaultsColumns
+                    .Where = sWhere
+                End With
+                iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
+                moTrans = New Object() {Nothing, txtPayerU1}
+                With mcTrans
+                    .Init()
+                    .Trans = "select"
+                    .Table = "practice_ud"
+                    .Columns = "ud_practice_payer1"
+                    .Where = sWhere
+                End With
+                iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
+                mabTabLoaded(0) = True
+                mabTabLoaded(20) = True
+
+            Case 17
+                ' The medical necessity advisor message of the general page.
+                MMAdvisorMsg(True)
+
+            Case 29
+                MMAdvisorMsg(False)
+
+            Case 40
+                ' The people page's provider labels.
+                MMLoadPatientProviderUDSpread()
+        End Select
+
+MMExit:
+        moTrans = Nothing
+        Exit Sub
+LocalError:
+        gcMisc.MMErrorMsg(Err, TypeName(Me), "SQL " & iMode)
+        Resume MMExit
     End Sub
 
 End Class

@@ -1,0 +1,76 @@
+-- Issue 52: the practice preferences screen (200 frmPracticePrefs) reads and writes the practice preference tables
+-- that 267's caches select (411 and earlier make them). Beside those it needs the statements page's first user
+-- defined line (practice_defaults.def_stmt_info, which its statements load selects) and the medical necessity
+-- advisor messages of its general page (advisor_messages, group 8). The screen's reads and writes take each row's
+-- row version (row_timestamp), as enterprise_prefs' do.
+ALTER TABLE practice_defaults ADD COLUMN IF NOT EXISTS def_stmt_info varchar(255);
+
+CREATE TABLE IF NOT EXISTS advisor_messages (
+    practice_id varchar(4),
+    group_id int,
+    message varchar(255),
+    href_link varchar(255)
+);
+
+ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+ALTER TABLE practice_defaults ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+ALTER TABLE practice_forms ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+ALTER TABLE practice_ud ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+ALTER TABLE practice_tasks ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+ALTER TABLE practice_alerts ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+ALTER TABLE practice_budget ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+ALTER TABLE practice_tax ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+ALTER TABLE advisor_messages ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+
+-- The screen's load hides the discount and benefit options that the system says to hide.
+ALTER TABLE sys_info ADD COLUMN IF NOT EXISTS hide_discount_ind char(1);
+ALTER TABLE sys_info ADD COLUMN IF NOT EXISTS hide_benefit_info_ind char(1);
+
+-- Lists that the screen's load fills: the contract edits' roles, the approval profiles and the practice's default
+-- account profile (tasks), the behavioral health base minute rounding.
+CREATE TABLE IF NOT EXISTS contract_edits (
+    contract_edit_id int,
+    description varchar(255)
+);
+ALTER TABLE practice_contract_edits ADD COLUMN IF NOT EXISTS roles_display_only char(1);
+CREATE TABLE IF NOT EXISTS contract_edit_sec_group (
+    practice_id varchar(4),
+    contract_edit_sec_grp_id varchar(36),
+    sec_group_id int
+);
+CREATE TABLE IF NOT EXISTS approval_profile_mstr (
+    approval_profile_id varchar(36),
+    practice_id varchar(4),
+    description varchar(255),
+    delete_ind char(1)
+);
+CREATE TABLE IF NOT EXISTS approval_profile_xref (
+    approval_profile_id varchar(36),
+    location_id varchar(36),
+    delete_ind char(1)
+);
+ALTER TABLE practice_tasks ADD COLUMN IF NOT EXISTS account_profile_id varchar(36);
+CREATE TABLE IF NOT EXISTS payer_mstr_bh_min_rnd (
+    payer_id varchar(36),
+    bh_base_min_sim_cd varchar(40),
+    bh_bill_rounding_base_cd varchar(40),
+    practice_id varchar(4)
+);
+
+-- The sliding fee alerts grid's flags.
+ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS slide_alert_schedule_ind char(1);
+ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS slide_alert_discount_ind char(1);
+ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS slide_alert_family_size_ind char(1);
+ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS slide_alert_income_ind char(1);
+ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS slide_alert_min_value_ind char(1);
+ALTER TABLE practice_misc ADD COLUMN IF NOT EXISTS slide_alert_verify_dt_ind char(1);
+
+-- The patient info bar page (009's PatientInfoBarPreferencesControl) lists the demographics templates with their
+-- permission positions and the demographics tables.
+ALTER TABLE templates ADD COLUMN IF NOT EXISTS perm_pos int;
+ALTER TABLE templates ADD COLUMN IF NOT EXISTS template_display_name varchar(255);
+ALTER TABLE templates ADD COLUMN IF NOT EXISTS source_template varchar(255);
+CREATE TABLE IF NOT EXISTS tables (
+    table_name varchar(128),
+    table_type varchar(40)
+);
