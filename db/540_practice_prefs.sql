@@ -74,3 +74,14 @@ CREATE TABLE IF NOT EXISTS tables (
     table_name varchar(128),
     table_type varchar(40)
 );
+
+-- The electronic billing page's type of bill: the UB-92 facility types (the first digit), as the facility type
+-- combo lists them (code_tables 'ub92_facility_type').
+INSERT INTO code_tables (code_type, code, description)
+SELECT 'ub92_facility_type', v.code, v.description
+FROM (VALUES
+    ('1', 'Hospital'), ('2', 'Skilled Nursing'), ('3', 'Home Health'),
+    ('4', 'Religious Nonmedical Health Care Institution'), ('6', 'Intermediate Care'),
+    ('7', 'Clinic'), ('8', 'Special Facility')
+) AS v(code, description)
+WHERE NOT EXISTS (SELECT 1 FROM code_tables ct WHERE ct.code_type = 'ub92_facility_type' AND ct.code = v.code);

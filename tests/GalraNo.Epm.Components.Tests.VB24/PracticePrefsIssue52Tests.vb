@@ -65,11 +65,18 @@ Public Class PracticePrefsIssue52Tests
                          Dim text = form.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                          If text IsNot Nothing Then
                              messages.Add(CStr(text.GetValue(form)))
-                             form.Close()
+                             ' The closing screen's question whether to save is answered No; any other message is closed.
+                             Dim no = form.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "No")
+                             If no IsNot Nothing Then no.PerformClick() Else form.Close()
                          ElseIf Not handled AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic) IsNot Nothing) Then
                              handled = True
                              Try
                                  onScreen(form)
+                                 ' A screen that OK or Cancel left open (its save stopped at a message) is closed.
+                                 If Not form.IsDisposed AndAlso form.Visible Then
+                                     messages.Add("(left open)")
+                                     form.Close()
+                                 End If
                              Catch ex As Exception
                                  If err Is Nothing Then err = ex
                                  form.Close()
@@ -80,21 +87,95 @@ Public Class PracticePrefsIssue52Tests
         Return messages
     End Function
 
-    ' The screen opens as the menu opens it and loads to its end.
+    ''' <summary>Selects the combo's item whose tag begins with the code (a code list item's tag is the code, a tab, ...).</summary>
+    Private Shared Sub SelectCode(ByVal combo As Object, ByVal code As String)
+        For i As Integer = 0 To CInt(CallByName(combo, "ListCount", CallType.Get)) - 1
+            If (CallByName(combo, "RowTagVariant", CallType.Get, i) & "").Split(ControlChars.Tab)(0) = code Then
+                CallByName(combo, "ListIndex", CallType.Let, i)
+                Return
+            End If
+        Next
+        Throw New InvalidOperationException("No item " & code)
+    End Sub
+
+    ''' <summary>Shows a page as the tab control does (its Switch event, which loads the page, comes by a timer).</summary>
+    Private Shared Sub ShowPage(ByVal form As Form, ByVal iTab As Integer)
+        CallByName(Member(form, "tabPreferences"), "CurrTab", CallType.Let, iTab)
+        Dim until = DateTime.Now.AddSeconds(20)
+        While Not CType(Member(form, "mabTabLoaded"), Boolean())(iTab) AndAlso DateTime.Now < until
+            Application.DoEvents()
+        End While
+    End Sub
+
+    ' The job: a check box, a text and a combo changed on the general, electronic billing (claims) and statements pages
+    ' are saved by OK to the practice's preference rows, 267's caches read them back, and the screen shows them again.
     <Fact>
-    Public Sub PracticePreferencesOpen()
+    Public Sub ChangesOnThreePagesAreSavedAndShownAgain()
         Using s = NewSession()
             s.Open()
-            Dim shown As String = Nothing
             Dim failure As Exception = Nothing
-            Dim messages = Open(s, Sub(form)
-                                       shown = form.GetType().Name
-                                       CType(Member(form, "cmdCancel"), Button).PerformClick()
-                                   End Sub, failure)
-            Assert.Null(failure)
-            Assert.Empty(messages)
-            Assert.Equal("frmPracticePrefs", shown)
-            Clean(s)
+            Try
+                Dim messages = Open(s, Sub(form)
+                                           CType(Member(form, "chkSSNDup"), CheckBox).CheckState = CheckState.Checked
+                                           CType(Member(form, "txtCustomStatusBarText"), Control).Text = "Issue 52 Bar"
+                                           SelectCode(Member(form, "cboMedNecState"), "CA")
+                                           CType(Member(form, "chkBillEncDiags"), CheckBox).CheckState = CheckState.Checked
+                                           CType(Member(form, "txtBillFrequency"), Control).Text = "7"
+                                           SelectCode(Member(form, "cboFacilityType"), "7")
+                                           ShowPage(form, 3)
+                                           CType(Member(form, "chkShowVisitNumber"), CheckBox).CheckState = CheckState.Checked
+                                           CType(Member(form, "txtStateUD1"), Control).Text = "Issue 52 Line"
+                                           CallByName(Member(form, "cboStmtAging"), "ListIndex", CallType.Let, 1)
+                                           CType(Member(form, "cmdOK"), Button).PerformClick()
+                                       End Sub, failure)
+                Assert.Null(failure)
+                Assert.Equal("", String.Join(" / ", messages))
+                Assert.Equal("Y|Issue 52 Bar|CA|Y|7|7", s.Value("SELECT ss_dup_chk_ind || '|' || custom_statusbar_text || '|' || medical_necessity_state || '|' || bill_enc_diags_ind || '|' || ub_typeofbill_pos3 || '|' || ub_typeofbill_pos1 FROM practice_misc WHERE practice_id = @p0", PracticeId))
+                Dim aging = CStr(s.Value("SELECT stmt_aging_type FROM practice_forms WHERE practice_id = @p0", PracticeId))
+                Assert.Equal("Y|Issue 52 Line", s.Value("SELECT f.stmt_show_visit_nbr_ind || '|' || d.def_stmt_info FROM practice_forms f, practice_defaults d WHERE f.practice_id = @p0 AND d.practice_id = f.practice_id", PracticeId))
+                ' Another EPM session's caches (this one's keep what they read at the screen's load until their refresh).
+                Dim db As New GalraNo.Epm.Components.Odbc.NGEPMCDB()
+                db.MMMisc = s.Misc
+                Assert.Equal(-1S, db.DBInitEnvironment())
+                Assert.Equal("Issue 52 Bar", CStr(db.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmCustomStatusbarText)))
+                Assert.Equal("7", CStr(db.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmUBTypeOfBillPos1)))
+                Assert.Equal(aging, CStr(db.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmStmtAgingType)))
+
+                Dim shown As String = Nothing
+                Open(s, Sub(form)
+                            ShowPage(form, 3)
+                            shown = String.Join("|", CType(Member(form, "chkSSNDup"), CheckBox).CheckState, CType(Member(form, "txtCustomStatusBarText"), Control).Text,
+                                                CType(Member(form, "chkBillEncDiags"), CheckBox).CheckState, CType(Member(form, "txtBillFrequency"), Control).Text,
+                                                CType(Member(form, "chkShowVisitNumber"), CheckBox).CheckState, CType(Member(form, "txtStateUD1"), Control).Text,
+                                                CallByName(Member(form, "cboStmtAging"), "ListIndex", CallType.Get))
+                            CType(Member(form, "cmdCancel"), Button).PerformClick()
+                        End Sub, failure)
+                Assert.Null(failure)
+                Assert.Equal("Checked|Issue 52 Bar|Checked|7|Checked|Issue 52 Line|1", shown)
+            Finally
+                Clean(s)
+            End Try
+        End Using
+    End Sub
+
+    ' An invalid NPI on the general page: OK gives the form's own message and saves nothing.
+    <Fact>
+    Public Sub AnInvalidNpiIsRefusedAndNothingIsSaved()
+        Using s = NewSession()
+            s.Open()
+            Dim failure As Exception = Nothing
+            Try
+                Dim messages = Open(s, Sub(form)
+                                           CType(Member(form, "chkSSNDup"), CheckBox).CheckState = CheckState.Checked
+                                           CType(Member(form, "txtNationalProviderID"), Control).Text = "1234567890"
+                                           CType(Member(form, "cmdOK"), Button).PerformClick()
+                                       End Sub, failure)
+                Assert.Null(failure)
+                Assert.Equal("You have entered an invalid NPI number.", messages.First())
+                Assert.Null(s.Value("SELECT ss_dup_chk_ind FROM practice_misc WHERE practice_id = @p0", PracticeId))
+            Finally
+                Clean(s)
+            End Try
         End Using
     End Sub
 
