@@ -20,6 +20,7 @@ ALTER TABLE practice_tasks ADD COLUMN IF NOT EXISTS row_timestamp bytea;
 ALTER TABLE practice_alerts ADD COLUMN IF NOT EXISTS row_timestamp bytea;
 ALTER TABLE practice_budget ADD COLUMN IF NOT EXISTS row_timestamp bytea;
 ALTER TABLE practice_tax ADD COLUMN IF NOT EXISTS row_timestamp bytea;
+ALTER TABLE practice_as ADD COLUMN IF NOT EXISTS row_timestamp bytea;
 ALTER TABLE advisor_messages ADD COLUMN IF NOT EXISTS row_timestamp bytea;
 
 -- The screen's load hides the discount and benefit options that the system says to hide.

@@ -65,6 +65,72 @@ Partial Friend Class frmPracticePrefs
     Private Const StmtMiscColumns As String = "dunning_mstr_id, remit_to"
 
     ''' <summary>
+    ''' Reads one practice table's columns into the controls (slot n for column n) for the practice,
+    ''' with the combos' code lists of asCodeLists (slot n) loaded first.
+    ''' </summary>
+    Private Function LoadPracticeRow(ByVal sTable As String, ByVal sColumns As String, ByVal oControls() As Object, Optional ByVal asCodeLists() As String = Nothing) As Short
+        Dim i As Integer
+        If asCodeLists IsNot Nothing Then
+            With mcTrans
+                .Init()
+                .Trans = "select"
+                .Table = sTable
+                .Columns = sColumns
+                For i = 1 To UBound(asCodeLists)
+                    If Not String.IsNullOrEmpty(asCodeLists(i)) Then .CodeListFile(i) = asCodeLists(i)
+                Next i
+            End With
+            gcMisc.Process(gcOdbc.DBSetMaxLengths(oControls, mcTrans, Nothing))
+        End If
+        With mcTrans
+            .Init()
+            .Trans = "select"
+            .Table = sTable
+            .Columns = sColumns
+            .Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
+        End With
+        Return gcMisc.Process(gcOdbc.DBTransSingle(oControls, mcTrans, Nothing))
+    End Function
+
+    ' Accounting page (8): the default transaction codes.
+    Private Const AcctDefaultsColumns As String = "def_pay_tran, def_adj_tran, def_pay_acct, def_adj_acct, def_brilelix_pay_tran, def_optik_pay_tran, " _
+        & "def_app_enc_credit_tran, def_app_enc_debit_tran, def_app_acct_credit_tran, def_app_acct_debit_tran, def_vis2acct_debit, def_vis2acct_credit, def_void_charge_tran"
+
+    Private Function AcctDefaultsControls() As Object()
+        Return New Object() {Nothing, cboSelfPayment, cboSelfAdjust, cboAccountPayment, cboAccountAdjust, cboBrileLixPayTran, cboOptikPayTran,
+            cboAppVisCr, cboAppVisDeb, cboAppAcctCr, cboAppAcctDeb, cboVis2Acct_debit, cboVis2Acct_credit, cboVoidChargeAdjust}
+    End Function
+
+    ' Inkjet stock page (7): the remittance options and the header offsets.
+    Private Const InkjetFormsColumns As String = "check_payable_ind, address_ind, remit_ind, demand_ind, show_amt_ind, add_ind, return_add_ind, " _
+        & "stmt_hdr_offset1_top, stmt_hdr_offset1_left, stmt_hdr_offset2_top, stmt_hdr_offset2_left, stmt_hdr_offset3_top, stmt_hdr_offset3_left"
+
+    Private Function InkjetFormsControls() As Object()
+        Return New Object() {Nothing, chkCheckPayable, chkAddress, chkRemit, chkDemand, chkShowAmt, chkDefAdd, chkDefReturnAdd,
+            spnData(4), spnData(5), spnData(6), spnData(7), spnData(8), spnData(9)}
+    End Function
+
+    ' Reports page (9).
+    Private Const ReportsMiscColumns As String = "def_docuscan_agent, report_line_wrapping_ind, report_practice_title_show, lg_rpt_bypass_ind, " _
+        & "lg_rpt_bypass_floor, rpt_tp_sec_rpt_menu_only_ind, rpt_pref_loc_lim_prompt_ind"
+
+    Private Function ReportsMiscControls() As Object()
+        Return New Object() {Nothing, txtDocuScanAgent, chkRepLineWrap, chkRepPracTitleDefault, chkLgRptBypass,
+            txtLgRptBypassFloor, chkRptTypeSec, chkRptPrefLimitPrompt}
+    End Function
+
+    ' Alerts page (12): the appointment and authorization prompts.
+    Private Const AlertsAsColumns As String = "as_prompt_future_appts_ind, as_prompt_recall_ind, as_prompt_waitlist_ind, as_prompt_cancel_appts_ind, " _
+        & "as_number_cancel_appts, as_prompt_enc_auth_ind, as_prompt_enc_auth_count, as_prompt_unit_auth_ind, as_prompt_unit_auth_count, " _
+        & "as_prompt_maxamt_auth_ind, as_prompt_maxamt_auth_count"
+
+    Private Function AlertsAsControls() As Object()
+        Return New Object() {Nothing, chkFutureAppts, chkRecallPlan, chkWaitList, chkCancelAppts,
+            spnData(11), ChkEncAuthind, spnEncCount, ChkUnitAuthind, spnUnitCount,
+            ChkMaxAmtind, txtAuthMaxAmt}
+    End Function
+
+    ''' <summary>
     ''' Writes one practice table's columns from the controls (slot n for column n) and the
     ''' VarColumns from asVars (1-based): an update of the practice's row, or an insert of it when
     ''' the practice has none.
@@ -114,7 +180,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 4, 15, 16, 17, 29, 40
+            Case 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 29, 40
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -142,6 +208,64 @@ Partial Friend Class frmPracticePrefs
                 txtStmtCountPercent.Text = txtStmtCountPercent.Text & "%"
                 SavePracticeRow("practice_misc", StmtMiscColumns, New Object() {Nothing, cboDngMsgMstr, cboPrintOne})
                 mabTabDirty(3) = False
+
+            Case 5
+                ' Item billing page (5).
+                LoadPracticeRow("practice_misc", "auto_item_bill_ind, sup_zerobal_item_bill_ind", New Object() {Nothing, chkAutoItemBill, chkSupZeroItmBill})
+                LoadPracticeRow("practice_defaults", "def_item_bill_msg, def_item_bill_info", New Object() {Nothing, txtItemBillUD1, txtItemBillUD2})
+                mabTabLoaded(5) = True
+
+            Case 6
+                SavePracticeRow("practice_misc", "auto_item_bill_ind, sup_zerobal_item_bill_ind", New Object() {Nothing, chkAutoItemBill, chkSupZeroItmBill})
+                SavePracticeRow("practice_defaults", "def_item_bill_msg, def_item_bill_info", New Object() {Nothing, txtItemBillUD1, txtItemBillUD2})
+                mabTabDirty(5) = False
+
+            Case 7
+                ' Accounting page (8): the transaction code lists (those that LoadUtilizeCreditTransCodes
+                ' does not set take every code), then the practice's codes.
+                Dim asLists(13) As String
+                For iRet = 1 To 13
+                    asLists(iRet) = "mfTCM1,A,P"
+                Next iRet
+                LoadPracticeRow("practice_defaults", AcctDefaultsColumns, AcctDefaultsControls(), asLists)
+                LoadUtilizeCreditTransCodes()
+                LoadPracticeRow("practice_defaults", AcctDefaultsColumns, AcctDefaultsControls())
+                LoadPracticeRow("practice_misc", "bad_debt_credit, bad_debt_debit", New Object() {Nothing, cboBadDebt(0), cboBadDebt(1)}, New String() {Nothing, "mfTCM1,A,P", "mfTCM1,A,P"})
+                mabTabLoaded(8) = True
+
+            Case 8
+                SavePracticeRow("practice_defaults", AcctDefaultsColumns, AcctDefaultsControls())
+                SavePracticeRow("practice_misc", "bad_debt_credit, bad_debt_debit", New Object() {Nothing, cboBadDebt(0), cboBadDebt(1)})
+                mabTabDirty(8) = False
+
+            Case 9
+                ' Invoices page (4): the minimum amount.
+                LoadPracticeRow("practice_forms", "invoice_min_amt_ind, invoice_min_amt", New Object() {Nothing, chkInvoice(0), txtMinInvAmt})
+                mabTabLoaded(4) = True
+
+            Case 10
+                SavePracticeRow("practice_forms", "invoice_min_amt_ind, invoice_min_amt", New Object() {Nothing, chkInvoice(0), txtMinInvAmt})
+                mabTabDirty(4) = False
+
+            Case 11
+                ' Inkjet stock page (7).
+                LoadPracticeRow("practice_forms", InkjetFormsColumns, InkjetFormsControls())
+                LoadPracticeRow("practice_misc", "export_stock_id", New Object() {Nothing, txtStockId})
+                mabTabLoaded(7) = True
+
+            Case 12
+                SavePracticeRow("practice_forms", InkjetFormsColumns, InkjetFormsControls())
+                SavePracticeRow("practice_misc", "export_stock_id", New Object() {Nothing, txtStockId})
+                mabTabDirty(7) = False
+
+            Case 13
+                ' Reports page (9).
+                LoadPracticeRow("practice_misc", ReportsMiscColumns, ReportsMiscControls())
+                mabTabLoaded(9) = True
+
+            Case 14
+                SavePracticeRow("practice_misc", ReportsMiscColumns, ReportsMiscControls())
+                mabTabDirty(9) = False
 
             Case 15
                 ' General and electronic billing pages: saved.
@@ -195,6 +319,15 @@ Partial Friend Class frmPracticePrefs
             Case 17
                 ' The medical necessity advisor message of the general page.
                 MMAdvisorMsg(True)
+
+            Case 18
+                ' Alerts page (12): the appointment and authorization prompts.
+                LoadPracticeRow("practice_as", AlertsAsColumns, AlertsAsControls())
+                mabTabLoaded(12) = True
+
+            Case 19
+                SavePracticeRow("practice_as", AlertsAsColumns, AlertsAsControls())
+                mabTabDirty(12) = False
 
             Case 29
                 MMAdvisorMsg(False)
