@@ -92,6 +92,23 @@ Partial Friend Class frmPracticePrefs
         Return gcMisc.Process(gcOdbc.DBTransSingle(oControls, mcTrans, Nothing))
     End Function
 
+    ' Taxes page (33), loaded with the general page and saved by step 37.
+    Private Const TaxColumns As String = "apply_tx_by_line_ind, enable_tx_charges_ind, tx_exmpt_ind, apply_tx_rx_status_ind, " _
+        & "summarize_tx_by_line_ind, rollup_tx_on_corresp_ind, rollup_caption"
+
+    Private Function TaxControls() As Object()
+        Return New Object() {Nothing, chkApplyTaxByLine, chkEnbTaxCharges, chkEnbTxEx, chkRxStatus,
+            chkSumTaxByLine, chkRollUpTax, txtRollCaption}
+    End Function
+
+    ' EFTs page (17): loaded by step 24; no step of its own saves it, so the every-save step 15
+    ' does once it is loaded.
+    Private Const EftMiscColumns As String = "pat_pay_bad_debt_ind, pat_pay_budget_ind, pat_pay_desc_ind"
+
+    Private Function EftMiscControls() As Object()
+        Return New Object() {Nothing, chkPatPayBadDebt, chkPatPayBudget, chkPatPayDesc}
+    End Function
+
     ' Accounting page (8): the default transaction codes.
     Private Const AcctDefaultsColumns As String = "def_pay_tran, def_adj_tran, def_pay_acct, def_adj_acct, def_brilelix_pay_tran, def_optik_pay_tran, " _
         & "def_app_enc_credit_tran, def_app_enc_debit_tran, def_app_acct_credit_tran, def_app_acct_debit_tran, def_vis2acct_debit, def_vis2acct_credit, def_void_charge_tran"
@@ -180,7 +197,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 29, 40
+            Case 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 24, 29, 37, 40
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -272,6 +289,10 @@ Partial Friend Class frmPracticePrefs
                 SavePracticeRow("practice_misc", GeneralMiscColumns, GeneralMiscControls())
                 SavePracticeRow("practice_defaults", GeneralDefaultsColumns, GeneralDefaultsControls())
                 SavePracticeRow("practice_ud", "ud_practice_payer1", New Object() {Nothing, txtPayerU1})
+                If mabTabLoaded(17) Then
+                    SavePracticeRow("practice_misc", EftMiscColumns, EftMiscControls())
+                    SavePracticeRow("practice_defaults", "def_pat_pay_tran", New Object() {Nothing, cboPatPayTransCode})
+                End If
                 mabTabDirty(0) = False
                 mabTabDirty(20) = False
 
@@ -313,8 +334,10 @@ Partial Friend Class frmPracticePrefs
                     .Where = sWhere
                 End With
                 iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
+                LoadPracticeRow("practice_tax", TaxColumns, TaxControls())
                 mabTabLoaded(0) = True
                 mabTabLoaded(20) = True
+                mabTabLoaded(33) = True
 
             Case 17
                 ' The medical necessity advisor message of the general page.
@@ -329,8 +352,19 @@ Partial Friend Class frmPracticePrefs
                 SavePracticeRow("practice_as", AlertsAsColumns, AlertsAsControls())
                 mabTabDirty(12) = False
 
+            Case 24
+                ' EFTs page (17).
+                LoadPracticeRow("practice_misc", EftMiscColumns, EftMiscControls())
+                LoadPracticeRow("practice_defaults", "def_pat_pay_tran", New Object() {Nothing, cboPatPayTransCode}, New String() {Nothing, "mfTCM1,A,P"})
+                mabTabLoaded(17) = True
+
             Case 29
                 MMAdvisorMsg(False)
+
+            Case 37
+                ' Taxes page (33).
+                SavePracticeRow("practice_tax", TaxColumns, TaxControls())
+                mabTabDirty(33) = False
 
             Case 40
                 ' The people page's provider labels.
