@@ -86,3 +86,9 @@ FROM (VALUES
     ('7', 'Clinic'), ('8', 'Special Facility')
 ) AS v(code, description)
 WHERE NOT EXISTS (SELECT 1 FROM code_tables ct WHERE ct.code_type = 'ub92_facility_type' AND ct.code = v.code);
+
+-- The budget plans page's dunning message libraries (statement libraries) and collection agencies.
+CREATE TABLE IF NOT EXISTS statement_library_mstr (
+    statement_lib_id varchar(36)
+);
+ALTER TABLE agency_mstr ADD COLUMN IF NOT EXISTS delete_ind char(1);

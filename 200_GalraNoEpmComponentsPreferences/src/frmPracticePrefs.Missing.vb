@@ -197,7 +197,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 24, 29, 37, 40
+            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 24, 29, 37, 40
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -205,6 +205,18 @@ Partial Friend Class frmPracticePrefs
         On Error GoTo LocalError
 
         Select Case iMode
+            Case 2
+                ' Budget plans page (6): what LoadBudgetInfo reads, written back.
+                SavePracticeRow("practice_budget", "budget_min_month_pay, print_lead_days, grace_period_days, budget_min_percent_pay, budget_max_months, " _
+                        & "budget_days_till_defunct, budget_days_till_term, budget_dunning_mstr_id, budget_def_agency_id",
+                    New Object() {Nothing, txtMinPay, spnData(2), spnData(3), txtPercentOfSelfPay, spnData(17), spnData(16), spnData(18),
+                        cboBudgetDunning, cboBudgetAgency},
+                    "budget_def_type, budget_min_interval, budget_letter_ind",
+                    New String() {Nothing, If(cboBudgetTypeDefault.SelectedIndex = 1, "N", "P"),
+                        If(cboBudgetCycle.ListIndex >= 0 AndAlso cboBudgetCycle.ListIndex <= 6, New String() {"7D", "10D", "12D", "15D", "20D", "25D", "30D"}(cboBudgetCycle.ListIndex), ""),
+                        If(optBudget1.Checked, "Y", "N")})
+                mabTabDirty(6) = False
+
             Case 4
                 ' Statements page: what LoadStateInfo reads, written back.
                 SavePracticeRow("practice_defaults", StmtDefaultsColumns, New Object() {Nothing, txtStateUD1, txtStateUD2, txtStateUD3})
