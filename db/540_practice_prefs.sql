@@ -92,3 +92,9 @@ CREATE TABLE IF NOT EXISTS statement_library_mstr (
     statement_lib_id varchar(36)
 );
 ALTER TABLE agency_mstr ADD COLUMN IF NOT EXISTS delete_ind char(1);
+
+-- The external interface page's exchanges (external_system_pract), with the flags the enterprise's carry.
+ALTER TABLE external_system_pract ADD COLUMN IF NOT EXISTS default_content_generator char(1);
+ALTER TABLE external_system_pract ADD COLUMN IF NOT EXISTS export_preferred_ind char(1);
+ALTER TABLE external_system_pract ADD COLUMN IF NOT EXISTS export_ind char(1);
+ALTER TABLE external_system_pract ADD COLUMN IF NOT EXISTS import_ind char(1);

@@ -197,7 +197,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 24, 29, 37, 40
+            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 24, 29, 37, 40, 41
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -301,6 +301,7 @@ Partial Friend Class frmPracticePrefs
                 SavePracticeRow("practice_misc", GeneralMiscColumns, GeneralMiscControls())
                 SavePracticeRow("practice_defaults", GeneralDefaultsColumns, GeneralDefaultsControls())
                 SavePracticeRow("practice_ud", "ud_practice_payer1", New Object() {Nothing, txtPayerU1})
+                MMAdvisorMsg(False)
                 If mabTabLoaded(17) Then
                     SavePracticeRow("practice_misc", EftMiscColumns, EftMiscControls())
                     SavePracticeRow("practice_defaults", "def_pat_pay_tran", New Object() {Nothing, cboPatPayTransCode})
@@ -347,12 +348,14 @@ Partial Friend Class frmPracticePrefs
                 End With
                 iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
                 LoadPracticeRow("practice_tax", TaxColumns, TaxControls())
+                MMLoadVisitUDSpread()
+                MMLoadPatientProviderUDSpread()
                 mabTabLoaded(0) = True
                 mabTabLoaded(20) = True
                 mabTabLoaded(33) = True
 
             Case 17
-                ' The medical necessity advisor message of the general page.
+                ' The medical necessity advisor message of the general page (saved by step 15).
                 MMAdvisorMsg(True)
 
             Case 18
@@ -371,7 +374,31 @@ Partial Friend Class frmPracticePrefs
                 mabTabLoaded(17) = True
 
             Case 29
-                MMAdvisorMsg(False)
+                ' The general page's relationship requirements (MMLoadRelationRequire's rows 2 to 7):
+                ' a checked row is one whose flag cell shows a picture.
+                Dim asRelat(6) As String
+                Dim iRow As Integer
+                With sprRelationReq
+                    For iRow = 2 To 7
+                        .Col = 2
+                        .Row = iRow
+                        asRelat(iRow - 1) = If(.TypePictPicture Is Nothing, "N", "Y")
+                    Next iRow
+                    .Row = -1
+                    .Col = -1
+                End With
+                With mcTrans
+                    .Init()
+                    .Trans = "update"
+                    .Table = "practice_misc"
+                    .VarColumns = "relat_req_address_ind, relat_req_city_ind, relat_req_state_ind, relat_req_zip_ind, relat_require_dob_ind, relat_require_sex_ind"
+                    For iRow = 1 To 6
+                        .Vars(iRow) = asRelat(iRow)
+                    Next iRow
+                    .Where = sWhere
+                End With
+                ReDim moTrans(0)
+                iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
 
             Case 37
                 ' Taxes page (33).
@@ -379,8 +406,50 @@ Partial Friend Class frmPracticePrefs
                 mabTabDirty(33) = False
 
             Case 40
-                ' The people page's provider labels.
-                MMLoadPatientProviderUDSpread()
+                ' The practice's health information exchanges (external systems), as the enterprise
+                ' preferences list the enterprise's.
+                With mcTrans
+                    .Init()
+                    .Trans = "SELECT "
+                    .Table = " external_system_pract P WITH(NOLOCK), external_system S WITH(NOLOCK)"
+                    .Columns = " P.practice_id, S.external_system_name, P.external_system_id, P.default_content_generator, P.mpi_preferred_ind, P.mpi_ind, P.export_preferred_ind, P.export_ind, P.import_ind "
+                    .Where = " WHERE P.external_system_id = S.external_system_id AND P.practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
+                    .OrderBy = " ORDER BY S.external_system_name "
+                End With
+                iRet = gcMisc.Process(gcOdbc.DBTransMulti(mclstMultipleRHIOs, mcTrans, miNumCols, mlNumRows))
+
+            Case 41
+                ' External interface page (22): the exchanges are replaced wholesale, one row per list
+                ' entry; columns 9 to 14 show the six flags (a blank picture is 'N').
+                Dim bTrans() As MITAREXTransTSType
+                Dim iCtr As Integer
+                Dim nRHIOs As Integer
+                ReDim bTrans(1)
+                bTrans(1) = New MITAREXTransTSType
+                bTrans(1).Sql = " DELETE external_system_pract WHERE practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' "
+                iRet = gcMisc.Process(gcOdbc.DBExecManyTS(bTrans))
+                iCtr = 0
+                ReDim bTrans(iCtr)
+                For nRHIOs = 0 To mclstMultipleRHIOs.ListCount - 1
+                    iCtr = iCtr + 1
+                    ReDim Preserve bTrans(iCtr)
+                    bTrans(iCtr) = New MITAREXTransTSType
+                    With bTrans(iCtr)
+                        .Init()
+                        .Sql = "INSERT INTO external_system_pract (practice_id, external_system_id, default_content_generator, mpi_preferred_ind, mpi_ind, export_preferred_ind, export_ind, import_ind) " _
+                        & "VALUES ('" & Replace(gcMisc.PracticeID, "'", "''") _
+                        & "', '" & Replace(mclstMultipleRHIOs.TextMatrix(nRHIOs, 2, Nothing), "'", "''") _
+                        & "', '" & IIf(TypeOf mclstMultipleRHIOs.CellPicture(nRHIOs, 9, Nothing) Is GalraNo.Epm.Components.ListBox.MITAREXListBox.MITAREXNullImage, "N", "Y") _
+                        & "', '" & IIf(TypeOf mclstMultipleRHIOs.CellPicture(nRHIOs, 10, Nothing) Is GalraNo.Epm.Components.ListBox.MITAREXListBox.MITAREXNullImage, "N", "Y") _
+                        & "', '" & IIf(TypeOf mclstMultipleRHIOs.CellPicture(nRHIOs, 11, Nothing) Is GalraNo.Epm.Components.ListBox.MITAREXListBox.MITAREXNullImage, "N", "Y") _
+                        & "', '" & IIf(TypeOf mclstMultipleRHIOs.CellPicture(nRHIOs, 12, Nothing) Is GalraNo.Epm.Components.ListBox.MITAREXListBox.MITAREXNullImage, "N", "Y") _
+                        & "', '" & IIf(TypeOf mclstMultipleRHIOs.CellPicture(nRHIOs, 13, Nothing) Is GalraNo.Epm.Components.ListBox.MITAREXListBox.MITAREXNullImage, "N", "Y") _
+                        & "', '" & IIf(TypeOf mclstMultipleRHIOs.CellPicture(nRHIOs, 14, Nothing) Is GalraNo.Epm.Components.ListBox.MITAREXListBox.MITAREXNullImage, "N", "Y") _
+                        & "' )"
+                    End With
+                Next
+                If iCtr > 0 Then iRet = gcMisc.Process(gcOdbc.DBExecManyTS(bTrans))
+                mabTabDirty(22) = False
         End Select
 
 MMExit:
