@@ -98,3 +98,19 @@ ALTER TABLE external_system_pract ADD COLUMN IF NOT EXISTS default_content_gener
 ALTER TABLE external_system_pract ADD COLUMN IF NOT EXISTS export_preferred_ind char(1);
 ALTER TABLE external_system_pract ADD COLUMN IF NOT EXISTS export_ind char(1);
 ALTER TABLE external_system_pract ADD COLUMN IF NOT EXISTS import_ind char(1);
+
+-- The resources page's links (practice_resources, practice '-1' holding the defaults) and their history.
+CREATE TABLE IF NOT EXISTS practice_resources (
+    practice_id varchar(4),
+    module_id int,
+    resource_id int,
+    url varchar(2000)
+);
+CREATE TABLE IF NOT EXISTS practice_resources_history (
+    uniq_hist_id varchar(36),
+    practice_id varchar(4),
+    module_id int,
+    resource_id int,
+    old_url varchar(2000),
+    new_url varchar(2000)
+);

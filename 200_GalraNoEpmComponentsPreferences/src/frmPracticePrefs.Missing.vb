@@ -109,6 +109,13 @@ Partial Friend Class frmPracticePrefs
         Return New Object() {Nothing, chkPatPayBadDebt, chkPatPayBudget, chkPatPayDesc}
     End Function
 
+    ' e-Rx page (29): the EDI login, loaded with the general page and saved by step 30.
+    Private Const EdiFormsColumns As String = "stmt_edi_acct_id, stmt_edi_username, stmt_edi_practice_id, stmt_edi_password"
+
+    Private Function EdiFormsControls() As Object()
+        Return New Object() {Nothing, txtEDIAccount, txtEDIUsername, txtEDIPracticeID, txtEDIPassword}
+    End Function
+
     ' Accounting page (8): the default transaction codes.
     Private Const AcctDefaultsColumns As String = "def_pay_tran, def_adj_tran, def_pay_acct, def_adj_acct, def_brilelix_pay_tran, def_optik_pay_tran, " _
         & "def_app_enc_credit_tran, def_app_enc_debit_tran, def_app_acct_credit_tran, def_app_acct_debit_tran, def_vis2acct_debit, def_vis2acct_credit, def_void_charge_tran"
@@ -197,7 +204,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 24, 29, 37, 40, 41
+            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 23, 24, 29, 30, 37, 38, 39, 40, 41
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -348,11 +355,13 @@ Partial Friend Class frmPracticePrefs
                 End With
                 iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
                 LoadPracticeRow("practice_tax", TaxColumns, TaxControls())
+                LoadPracticeRow("practice_forms", EdiFormsColumns, EdiFormsControls())
                 MMLoadVisitUDSpread()
                 MMLoadPatientProviderUDSpread()
                 mabTabLoaded(0) = True
                 mabTabLoaded(20) = True
                 mabTabLoaded(33) = True
+                mabTabLoaded(29) = True
 
             Case 17
                 ' The medical necessity advisor message of the general page (saved by step 15).
@@ -366,6 +375,32 @@ Partial Friend Class frmPracticePrefs
             Case 19
                 SavePracticeRow("practice_as", AlertsAsColumns, AlertsAsControls())
                 mabTabDirty(12) = False
+
+            Case 23
+                ' Tasks page (14): MMLoadTasks' grid rows (2 to 11, 13 to 20 and 22, a flag set where
+                ' the cell shows a picture) and the default approval profile, written back.
+                Dim asTasks(19) As String
+                Dim iTaskRow As Integer
+                Dim iTaskCol As Integer = 0
+                With sprTasks
+                    For iTaskRow = 2 To 22
+                        If iTaskRow <> 12 AndAlso iTaskRow <> 21 Then
+                            iTaskCol += 1
+                            .Col = 2
+                            .Row = iTaskRow
+                            asTasks(iTaskCol) = If(.TypePictPicture Is Nothing, "N", "Y")
+                        End If
+                    Next iTaskRow
+                    .Row = -1
+                    .Col = -1
+                End With
+                SavePracticeRow("practice_tasks", "account_profile_id", New Object() {Nothing, cboApprovalProfile},
+                    "require_subject_ind, require_details_ind, require_status_ind, require_priority_ind, require_assigned_ind, require_start_date_ind, " _
+                    & "require_follow_up_date_ind, require_expiration_date_ind, require_sub_group1_ind, require_sub_group2_ind, " _
+                    & "require_comp_by_ind, require_comp_date_ind, require_comp_reason_ind, default_comp_by_ind, default_comp_date_ind, " _
+                    & "no_past_comp_date_ind, no_modification_comp_date_ind, no_modification_comp_user_ind, skip_claim_edit_task_ind",
+                    asTasks)
+                mabTabDirty(14) = False
 
             Case 24
                 ' EFTs page (17).
@@ -400,10 +435,24 @@ Partial Friend Class frmPracticePrefs
                 ReDim moTrans(0)
                 iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
 
+            Case 30
+                ' e-Rx page (29): the EDI login.
+                SavePracticeRow("practice_forms", EdiFormsColumns, EdiFormsControls())
+                mabTabDirty(29) = False
+
             Case 37
                 ' Taxes page (33).
                 SavePracticeRow("practice_tax", TaxColumns, TaxControls())
                 mabTabDirty(33) = False
+
+            Case 38
+                ' Resources page (36).
+                SaveResourcesInfo()
+                mabTabDirty(36) = False
+
+            Case 39
+                LoadResourcesInfo()
+                mabTabLoaded(36) = True
 
             Case 40
                 ' The practice's health information exchanges (external systems), as the enterprise
