@@ -116,6 +116,55 @@ Partial Friend Class frmPracticePrefs
         Return New Object() {Nothing, txtEDIAccount, txtEDIUsername, txtEDIPracticeID, txtEDIPassword}
     End Function
 
+    ''' <summary>
+    ''' The flags of a requirements grid's rows iFirst to iLast, header rows aiSkip left out, 1-based:
+    ''' "Y" where the flag cell (column 2) shows a picture, as the grids' loads set them.
+    ''' </summary>
+    Private Function GridFlags(ByVal oSpread As GalraNo.Epm.Components.UI.MITAREXSpread, ByVal iFirst As Integer, ByVal iLast As Integer, ByVal ParamArray aiSkip() As Integer) As String()
+        Dim asFlags As New List(Of String)
+        Dim iRow As Integer
+        asFlags.Add(Nothing)
+        With oSpread
+            For iRow = iFirst To iLast
+                If Array.IndexOf(aiSkip, iRow) < 0 Then
+                    .Col = 2
+                    .Row = iRow
+                    asFlags.Add(If(.TypePictPicture Is Nothing, "N", "Y"))
+                End If
+            Next iRow
+            .Row = -1
+            .Col = -1
+        End With
+        Return asFlags.ToArray()
+    End Function
+
+    ' The appointment requirements grid (scheduling page 2), rows 2 to 45 but header row 4, as
+    ' MMLoadASRequire reads them.
+    Private Const ASRequireFlagColumns As String = "as_require_refer_ind, as_require_rendering_ind, " _
+        & "as_require_birth_date_ind, as_require_day_phone_ind, as_require_home_phone_ind, as_req_primary_care_phys_ind, " _
+        & "as_require_pdp_ind, as_require_ssn_ind, as_req_con_pref_link_appt_ind, as_req_gender_ind, " _
+        & "as_req_race_ind, as_require_language_ind, as_require_religion_ind, as_require_church_ind, " _
+        & "as_req_homeless_uds_ind, as_req_mig_wrkr_uds_ind, as_req_lang_bar_uds_ind, as_req_prim_cov_uds_ind, as_req_pb_hsg_pr_cr_uds_ind, " _
+        & "as_req_scl_hlth_ctr_uds_ind, as_req_ethnicity_ind, as_req_tribal_affil_uds_ind, as_req_blood_quantum_uds_ind, " _
+        & "as_require_ud1_ind, as_require_ud2_ind, as_require_ud3_ind, as_require_ud4_ind, as_require_ud5_ind, as_require_ud6_ind, " _
+        & "as_require_ud7_ind, as_require_ud8_ind, as_require_ud9_ind, as_require_ud10_ind, as_require_ud11_ind, as_require_ud12_ind, " _
+        & "as_require_ud13_ind, as_require_ud14_ind, as_req_comm_code_ind, as_req_ihs_el_sts_uds_ind, " _
+        & "as_req_trib_class_uds_ind, as_req_decendancy_uds_ind, as_req_fam_info_uds_ind, as_req_veteran_status_uds_ind"
+
+    ' The chart requirements grid (patient information page 1), rows 2 to 46, as MMLoadChartRequire
+    ' reads them.
+    Private Const ChartRequireFlagColumns As String = "chart_require_birth_date_ind, chart_require_day_phone_ind, chart_require_home_phone_ind, " _
+        & "chrt_req_alt_phone_ind, chrt_req_sec_hm_phone_ind, chrt_req_email_ind, chrt_req_cell_phone_ind, chart_require_pcp_ind, " _
+        & "chart_require_pdp_ind, chart_require_ssn_ind, req_contact_pref_ind, chrt_req_race_ind, chart_require_language_ind, " _
+        & "chart_require_religion_ind, chart_require_church_ind, chrt_req_homeless_uds_ind, chrt_req_mig_wrkr_uds_ind, " _
+        & "chrt_req_lang_bar_uds_ind, chrt_req_prim_cov_uds_ind, chrt_req_pb_hs_prcr_uds_ind, chrt_req_scl_hl_ctr_uds_ind, " _
+        & "chrt_req_ethnicity_ind, chrt_req_tribal_affil_uds_ind, chrt_req_blood_quantum_uds_ind, " _
+        & "chart_require_ud1_ind, chart_require_ud2_ind, chart_require_ud3_ind, chart_require_ud4_ind, chart_require_ud5_ind, " _
+        & "chart_require_ud6_ind, chart_require_ud7_ind, chart_require_ud8_ind, chart_require_ud9_ind, chart_require_ud10_ind, " _
+        & "chart_require_ud11_ind, chart_require_ud12_ind, chart_require_ud13_ind, chart_require_ud14_ind, chrt_req_comm_code_ind, " _
+        & "chrt_req_head_household_ind, chrt_req_ihs_el_sts_uds_ind, chrt_req_trib_class_uds_ind, chrt_req_decendancy_uds_ind, " _
+        & "chrt_req_fam_info_uds_ind, chrt_req_vet_status_uds_ind"
+
     ' Accounting page (8): the default transaction codes.
     Private Const AcctDefaultsColumns As String = "def_pay_tran, def_adj_tran, def_pay_acct, def_adj_acct, def_brilelix_pay_tran, def_optik_pay_tran, " _
         & "def_app_enc_credit_tran, def_app_enc_debit_tran, def_app_acct_credit_tran, def_app_acct_debit_tran, def_vis2acct_debit, def_vis2acct_credit, def_void_charge_tran"
@@ -204,7 +253,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 23, 24, 29, 30, 37, 38, 39, 40, 41
+            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 23, 24, 26, 27, 29, 30, 37, 38, 39, 40, 41
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -407,6 +456,16 @@ Partial Friend Class frmPracticePrefs
                 LoadPracticeRow("practice_misc", EftMiscColumns, EftMiscControls())
                 LoadPracticeRow("practice_defaults", "def_pat_pay_tran", New Object() {Nothing, cboPatPayTransCode}, New String() {Nothing, "mfTCM1,A,P"})
                 mabTabLoaded(17) = True
+
+            Case 26
+                ' Scheduling page (2): the appointment requirements grid.
+                SavePracticeRow("practice_as", "", New Object() {Nothing}, ASRequireFlagColumns, GridFlags(sprASRequire, 2, 45, 4))
+                mabTabDirty(2) = False
+
+            Case 27
+                ' Patient information page (1): the chart requirements grid.
+                SavePracticeRow("practice_misc", "", New Object() {Nothing}, ChartRequireFlagColumns, GridFlags(sprChartRequire, 2, 46))
+                mabTabDirty(1) = False
 
             Case 29
                 ' The general page's relationship requirements (MMLoadRelationRequire's rows 2 to 7):
