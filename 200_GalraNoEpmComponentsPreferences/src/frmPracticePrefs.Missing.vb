@@ -253,7 +253,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 23, 24, 26, 27, 29, 30, 37, 38, 39, 40, 41
+            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 23, 24, 26, 27, 29, 30, 37, 38, 39, 40, 41
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -424,6 +424,18 @@ Partial Friend Class frmPracticePrefs
             Case 19
                 SavePracticeRow("practice_as", AlertsAsColumns, AlertsAsControls())
                 mabTabDirty(12) = False
+
+            Case 20
+                ' Fee ticket page (13): the assignment of benefits message, the third user defined
+                ' field's name and the last encounter's diagnoses.
+                LoadPracticeRow("practice_misc", "assign_benefits_msg", New Object() {Nothing, txtAssignment})
+                LoadPracticeRow("practice_forms", "fee_ticket_udf_3_name, last_enc_diags_ind", New Object() {Nothing, txtFeeTicketUser3Name, chkLastEncDiags})
+                mabTabLoaded(13) = True
+
+            Case 21
+                SavePracticeRow("practice_misc", "assign_benefits_msg", New Object() {Nothing, txtAssignment})
+                SavePracticeRow("practice_forms", "fee_ticket_udf_3_name, last_enc_diags_ind", New Object() {Nothing, txtFeeTicketUser3Name, chkLastEncDiags})
+                mabTabDirty(13) = False
 
             Case 23
                 ' Tasks page (14): MMLoadTasks' grid rows (2 to 11, 13 to 20 and 22, a flag set where
