@@ -114,3 +114,21 @@ CREATE TABLE IF NOT EXISTS practice_resources_history (
     old_url varchar(2000),
     new_url varchar(2000)
 );
+
+-- The order management page's performing entities, favorite tests and lab charge work group.
+CREATE TABLE IF NOT EXISTS lab_practice_vendors_xref (
+    practice_id varchar(4),
+    system_id int,
+    order_type char(1)
+);
+CREATE TABLE IF NOT EXISTS lab_favorite_mstr (
+    lab_favorite_id varchar(36),
+    lab_favorite_name varchar(255),
+    external_system_id int,
+    order_type char(1)
+);
+CREATE TABLE IF NOT EXISTS lab_favorite_xref (
+    lab_favorite_id varchar(36),
+    practice_id varchar(4)
+);
+ALTER TABLE practice_defaults ADD COLUMN IF NOT EXISTS lab_charge_workgroup_id varchar(36);

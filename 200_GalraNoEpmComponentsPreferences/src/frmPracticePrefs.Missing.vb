@@ -253,10 +253,14 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 23, 24, 26, 27, 29, 30, 37, 38, 39, 40, 41
+            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 23, 24, 26, 27, 29, 30, 35, 37, 38, 39, 40, 41
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
+
+        ' What the steps put into the controls is no change of the user's (as LoadBudgetInfo keeps it).
+        Dim bWasLoading As Boolean = mbLoading
+        mbLoading = True
 
         On Error GoTo LocalError
 
@@ -511,6 +515,14 @@ Partial Friend Class frmPracticePrefs
                 SavePracticeRow("practice_forms", EdiFormsColumns, EdiFormsControls())
                 mabTabDirty(29) = False
 
+            Case 35
+                ' Order management page (32): its lists that no other step fills.
+                LoadSelectedPerformingEntities()
+                LoadPracticeFavoriteTests()
+                LoadGroupToNotify()
+                LoadAutoReleaseOption()
+                mabTabLoaded(32) = True
+
             Case 37
                 ' Taxes page (33).
                 SavePracticeRow("practice_tax", TaxColumns, TaxControls())
@@ -574,6 +586,7 @@ Partial Friend Class frmPracticePrefs
 
 MMExit:
         moTrans = Nothing
+        mbLoading = bWasLoading
         Exit Sub
 LocalError:
         gcMisc.MMErrorMsg(Err, TypeName(Me), "SQL " & iMode)
