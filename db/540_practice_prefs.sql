@@ -132,3 +132,13 @@ CREATE TABLE IF NOT EXISTS lab_favorite_xref (
     practice_id varchar(4)
 );
 ALTER TABLE practice_defaults ADD COLUMN IF NOT EXISTS lab_charge_workgroup_id varchar(36);
+CREATE TABLE IF NOT EXISTS lab_reports (
+    practice_id varchar(4),
+    system_id varchar(36),
+    report_name varchar(255),
+    printer_id varchar(36)
+);
+CREATE TABLE IF NOT EXISTS report_printers (
+    id varchar(36),
+    alias varchar(255)
+);

@@ -253,7 +253,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 23, 24, 26, 27, 29, 30, 35, 37, 38, 39, 40, 41
+            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 23, 24, 26, 27, 29, 30, 35, 36, 37, 38, 39, 40, 41
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -522,6 +522,38 @@ Partial Friend Class frmPracticePrefs
                 LoadGroupToNotify()
                 LoadAutoReleaseOption()
                 mabTabLoaded(32) = True
+
+            Case 36
+                ' Order management page (32): the report system's default reports (the list's
+                ' columns 1 and 2, report name and system) with the default printer, replaced for
+                ' the system that msDeleteID names, or else the selected one.
+                Dim sSystemId As String = msDeleteID
+                Dim iReport As Integer
+                If String.IsNullOrEmpty(sSystemId) AndAlso cboOMReportSystem.ListIndex >= 0 Then sSystemId = CStr(cboOMReportSystem.ItemData(cboOMReportSystem.ListIndex))
+                If Not String.IsNullOrEmpty(sSystemId) Then
+                    With mcTrans
+                        .Init()
+                        .Trans = "delete"
+                        .Table = "lab_reports"
+                        .Where = sWhere & " and system_id = '" & Replace(sSystemId, "'", "''") & "'"
+                    End With
+                    ReDim moTrans(0)
+                    iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
+                    For iReport = 0 To mclstDefaultReports.ListCount - 1
+                        With mcTrans
+                            .Init()
+                            .Trans = "insert"
+                            .Table = "lab_reports"
+                            .VarColumns = "practice_id, system_id, report_name, printer_id"
+                            .Vars(1) = gcMisc.PracticeID
+                            .Vars(2) = mclstDefaultReports.CellText(iReport, 2)
+                            .Vars(3) = mclstDefaultReports.CellText(iReport, 1)
+                            .Vars(4) = If(cboOMDefaultPrinter.ListIndex >= 0, CStr(cboOMDefaultPrinter.ItemData(cboOMDefaultPrinter.ListIndex)), "")
+                        End With
+                        iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
+                    Next iReport
+                End If
+                msDeleteID = Nothing
 
             Case 37
                 ' Taxes page (33).
