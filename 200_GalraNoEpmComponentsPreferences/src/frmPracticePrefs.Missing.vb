@@ -253,7 +253,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 23, 24, 26, 27, 29, 30, 35, 36, 37, 38, 39, 40, 41
+            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 23, 24, 26, 27, 29, 30, 31, 32, 35, 36, 37, 38, 39, 40, 41
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -514,6 +514,19 @@ Partial Friend Class frmPracticePrefs
                 ' e-Rx page (29): the EDI login.
                 SavePracticeRow("practice_forms", EdiFormsColumns, EdiFormsControls())
                 mabTabDirty(29) = False
+
+            Case 31
+                ' EHR page (30): the practice's encounter flags.
+                SavePracticeRow("practice_misc", "set_enc_dt_billable_dt_ind, pat_proc_act_lck_enc_ind", New Object() {Nothing, chkSetEncTSBillableDate, chkAllowActLckEnc})
+                mabTabDirty(30) = False
+
+            Case 32
+                ' EHR page (30): the title bar and application look choices, then the practice's
+                ' encounter flags.
+                LoadTitleBarChoices()
+                LoadApplicationLookChoices()
+                LoadPracticeRow("practice_misc", "set_enc_dt_billable_dt_ind, pat_proc_act_lck_enc_ind", New Object() {Nothing, chkSetEncTSBillableDate, chkAllowActLckEnc})
+                mabTabLoaded(30) = True
 
             Case 35
                 ' Order management page (32): its lists that no other step fills.
