@@ -1,6 +1,8 @@
 ' Members of the practice preferences form that its other files call and none holds: its database
-' steps (SQL, by mode: 2 to 41, the three load steps below and the payer-specific audit step),
-' which say so. The letter filter the letter combos use is written from its caller.
+' steps (SQL, by the mode constants of frmPracticePrefs.vb), written from the loads and saves of the
+' form's own code and the columns that 267's practice caches select; the medication page's steps
+' (33, 34) and the FQHC associations' (28), whose columns no file gives, say so. The letter filter
+' the letter combos use is written from its caller.
 Imports GalraNo.Shared.Letters
 
 Partial Friend Class frmPracticePrefs
