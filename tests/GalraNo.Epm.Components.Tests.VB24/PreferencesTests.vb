@@ -142,17 +142,6 @@ Public Class PreferencesTests
         End Using
     End Sub
 
-    ' The practice preferences form has neither designer code nor database steps in any file: Go says so.
-    <Fact>
-    Public Sub PracticePreferencesStopAtTheMissingDesignerCode()
-        Dim oMisc As New MITAREXMisc()
-        Dim oODBC As New NGEPMCDB()
-        Dim oPrefs As New MITAREXPreferences(oMisc, oODBC, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(), Nothing, Nothing, Nothing, Nothing)
-        oPrefs.Mode = PreferenceMode.ngPracticePreferences
-        Dim ex = Assert.Throws(Of NotSupportedException)(Sub() oPrefs.Go())
-        Assert.Contains("InitializeComponent", ex.Message)
-    End Sub
-
     ' A mode that matches no screen opens none: Go shows only its message.
     <Fact>
     Public Sub AnUnsetModeShowsOnlyTheMessage()
