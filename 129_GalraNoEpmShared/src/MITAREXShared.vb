@@ -492,7 +492,7 @@ Public Class MITAREXShared
     '  Purpose: Launch the Monthly SIM Amount Transaction report.
     ' ********************************************************************************
     Public Sub MMRptMonthlySIMAmountTransactions()
-        modReportListings.MMRptMonthlySIMAmountTransactions(sValue:=Nothing)
+        modReportListings.MMRptMonthlySIMAmountTransactions(sValue:="Service Item Summary With Extended Amt And Transactions")
 
     End Sub
 
@@ -2807,7 +2807,7 @@ Public Class MITAREXShared
     ''' can set the month.
     ''' </summary>
     Public Sub MMRptMonthlySIMAmountTransactions1() Implements INGEPMCShared.MMRptMonthlySIMAmountTransactions
-        modReportListings.MMRptMonthlySIMAmountTransactions(sValue:=Nothing)
+        modReportListings.MMRptMonthlySIMAmountTransactions(sValue:="Service Item Summary With Extended Amt And Transactions")
     End Sub
 
     Public Sub MMRptMonthlySIMTransactionsSource1() Implements INGEPMCShared.MMRptMonthlySIMTransactionsSource
