@@ -24,3 +24,13 @@ CREATE OR REPLACE FUNCTION fn_get_diag_cat_list(p_icd9cm_code_id text) RETURNS t
       JOIN icd_category_mstr icd ON x.icd_category_id = icd.icd_category_id
      WHERE d.icd9cm_code_id = p_icd9cm_code_id
 $$ LANGUAGE sql STABLE;
+-- The location's CLIA number (the activity detail's rendering CLIA step, location_mstr l).
+ALTER TABLE location_mstr ADD COLUMN IF NOT EXISTS clia_id varchar(15);
+-- A provider's number at a payer, and the one of its default payer (the activity detail's referring UPIN steps and
+-- 043's provider UPIN list, provider_payers pp).
+CREATE TABLE IF NOT EXISTS provider_payers (
+    provider_id         uuid,
+    payer_id            uuid,
+    provider_payer_nbr  varchar(20),
+    default_payer_ind   char(1)
+);
