@@ -78,9 +78,9 @@ Friend Enum TempTableType
     PatListOne = 43
     PatListTwo = 44
     DiagCodes = 40
-    UserVisits = 26
+    UserVisits = 68
     ServiceItems = 23
-    SlidingFeeActionLog = 72
+    SlidingFeeActionLog = 50
     ListThree = 92
     ListFour = 93
     DListOne = 104
