@@ -1,0 +1,86 @@
+Imports GalraNo.Epm.Shared
+
+' Issue 51: the financial reports (243) that still stopped once every setup was written, each from 129's listing through
+' the filter screen (229) to the designer's rows (010), on rows of this class's practice, narrowed by a date range:
+' one charge of Dr Gamma's of 03/05/2025, created that day, on an encounter of Cora's billed to Acme.
+Public Class Issue51MoreReportsTests
+    Implements IDisposable
+
+    Private Const Practice As String = "9586"
+    Private Const Enterprise As String = "95861"
+    Private Const Cora As String = "c1111111-0000-0000-0000-000000009586"
+    Private Const Gamma As String = "a1111111-0000-0000-0000-000000009586"
+    Private Const Acme As String = "b1111111-0000-0000-0000-000000009586"
+    Private Const Visit As String = "e1111111-0000-0000-0000-000000009586"
+    Private Const Charge As String = "f1111111-0000-0000-0000-000000009586"
+
+    Public Sub New()
+        Clean()
+        Exec("INSERT INTO person (enterprise_id, practice_id, person_id, person_nbr, last_name, first_name) VALUES (@p0, @p1, @p2, '958601', 'More', 'Cora')", Enterprise, Practice, Cora)
+        Exec("INSERT INTO patient (enterprise_id, practice_id, person_id, med_rec_nbr) VALUES (@p0, @p1, @p2, '000000958601')", Enterprise, Practice, Cora)
+        Exec("INSERT INTO provider_mstr (provider_id, description, last_name, first_name, delete_ind) VALUES (@p0, 'Dr Gamma', 'Gamma', 'Gil', 'N')", Gamma)
+        Exec("INSERT INTO payer_mstr (payer_id, payer_name, delete_ind) VALUES (@p0, 'Acme Health', 'N')", Acme)
+        Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, billable_timestamp, rendering_provider_id, cob1_payer_id, billable_ind) VALUES (@p0, @p1, 958601, 'B', @p2, '2025-03-05 09:00', @p3, @p4, 'Y')",
+             Visit, Practice, Cora, UCase(Gamma), New Guid(Acme))
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, cpt4_code_id, quantity, amt, pat_amt, cob1_amt, begin_date_of_service, closing_date, create_timestamp, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'OV1', '99213', 1, 100, 40, 60, '2025-03-05', '2025-03-05', '2025-03-05', 'U')",
+             New Guid(Charge), Practice, New Guid(Visit), New Guid(Cora), New Guid(Gamma))
+        ' The practice's payer, as the anesthesia contractual analysis joins it.
+        Exec("INSERT INTO practice_payers (practice_id, payer_id) VALUES (@p0, @p1)", Practice, Acme)
+        Session(Practice, Enterprise)
+    End Sub
+
+    Private Sub Clean()
+        For Each table In {"practice_payers", "charges", "patient_encounter", "patient", "person"}
+            Exec("DELETE FROM " & table & " WHERE practice_id = @p0", Practice)
+        Next
+        Exec("DELETE FROM provider_mstr WHERE provider_id = @p0", Gamma)
+        Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", Acme)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Clean()
+        EndSession(Practice, Enterprise)
+    End Sub
+
+    ''' <summary>Sets the filter screen's date filter of that index to a custom range.</summary>
+    Private Shared Sub DateRange(ByVal filter As Form, ByVal index As Short, ByVal from As String, ByVal [to] As String)
+        Dim f As Object = filter
+        Dim cbo As Object = f.cboFilterDate(index)
+        For j As Integer = 0 To CInt(cbo.ListCount) - 1
+            If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
+        Next
+        f.txtFilterStartDate(index).CtlText = from
+        f.txtFilterEndDate(index).CtlText = [to]
+    End Sub
+
+    Private Shared Sub March(ByVal filter As Form)
+        DateRange(filter, 0, "03/01/2025", "03/31/2025")
+    End Sub
+
+    ' Monthly SIM amount as 129's menu entry starts it: the report under its title, the one service item of the
+    ' charge of March with its amount.
+    <Fact>
+    Public Sub MonthlySIMAmountFromTheMenu()
+        Dim report = RunReport(Sub() CType(New MITAREXShared(), INGEPMCShared).MMRptMonthlySIMAmountTransactions(), AddressOf March)
+        Assert.Empty(report.Messages)
+        Assert.Contains("Service Item Summary With Extended Amt And Transactions", report.Header)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Sv It")) = "OV1")
+        Assert.Equal("$100.00", row(report.Columns.IndexOf("Ext Amt")))
+    End Sub
+
+    ' The activity detail and the anesthesia contractual analysis, the charge created in March: its row, with no box
+    ' of the filter screen. (The charge's service and process dates are left empty: db/150 keeps them as timestamps,
+    ' which the given SQL's char(8) work-table columns do not take.)
+    <Fact>
+    Public Sub ActivityDetailAndAnesthesiaContractualAnalysisNarrowedByCreateDates()
+        Exec("UPDATE charges SET begin_date_of_service = NULL, closing_date = NULL WHERE practice_id = @p0", Practice)
+        For Each listing In {CType(AddressOf modReportListings.MMRptActivityDetail, Action), CType(AddressOf modReportListings.MMRptAnesContractualAnalysis, Action)}
+            Dim report = RunReport(listing, AddressOf March)
+            Assert.Empty(report.Messages)
+            Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Sv It")) = "OV1")
+            Assert.Equal("$100.00", row(report.Columns.IndexOf("Chg Amt")))
+            Assert.Equal("More, Cora", row(report.Columns.IndexOf("Name")))
+        Next
+    End Sub
+
+End Class
