@@ -584,8 +584,9 @@ Public Enum TransTypeFormat
     ngDBxMLFormat = 20003
     ngDateList = 20004
     ' Preferences (200): the number and money formats of its budget and fee columns; no format above stands for them.
+    ' As a column format 170 reads a value's base (Mod 1000): the foreign number's is text, the number as read.
     SingleNum = 20005
-    SingleNumForeign = 20006
+    SingleNumForeign = 20000
     Dollar = mmFormatMoney
     ' Preferences (200): the budget tab's number columns.
     Number = mmFormatInt

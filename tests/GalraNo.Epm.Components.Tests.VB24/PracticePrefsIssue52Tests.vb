@@ -6,9 +6,9 @@ Imports GalraNo.Epm.Components.Preferences
 ' preference rows.
 Public Class PracticePrefsIssue52Tests
 
-    Private Const UserId As Integer = 95201
-    Private Const PracticeId As String = "9521"
-    Private Const EnterpriseId As String = "95201"
+    Private Const UserId As Integer = 95931
+    Private Const PracticeId As String = "9593"
+    Private Const EnterpriseId As String = "95931"
 
     ' The practice's preference rows beside practice_misc (which EpmSession makes), as a practice has them.
     Private Shared ReadOnly PrefTables As String() = {"practice_defaults", "practice_forms", "practice_ud", "practice_tasks", "practice_alerts", "practice_budget"}
@@ -22,7 +22,7 @@ Public Class PracticePrefsIssue52Tests
             s.Exec("INSERT INTO " & t & " (practice_id) VALUES (@p0)", PracticeId)
         Next
         s.Exec("DELETE FROM practice_as WHERE practice_id = @p0", PracticeId)
-        s.Exec("INSERT INTO practice_as (row_id, practice_id) VALUES ('f5210000-0000-0000-0000-000000000001', @p0)", PracticeId)
+        s.Exec("INSERT INTO practice_as (row_id, practice_id) VALUES ('f5930000-0000-0000-0000-000000000001', @p0)", PracticeId)
         Return s
     End Function
 
@@ -126,6 +126,11 @@ Public Class PracticePrefsIssue52Tests
                                            CType(Member(form, "chkShowVisitNumber"), CheckBox).CheckState = CheckState.Checked
                                            CType(Member(form, "txtStateUD1"), Control).Text = "Issue 52 Line"
                                            CallByName(Member(form, "cboStmtAging"), "ListIndex", CallType.Let, 1)
+                                           ' The minimum percent and the check boxes read after it (order by name, full name).
+                                           CType(Member(form, "_chkState_9"), CheckBox).CheckState = CheckState.Checked
+                                           CType(Member(form, "txtStmtCountPercent"), Control).Text = "25.00%"
+                                           CType(Member(form, "_chkState_10"), CheckBox).CheckState = CheckState.Checked
+                                           CType(Member(form, "_chkState_12"), CheckBox).CheckState = CheckState.Checked
                                            CType(Member(form, "cmdOK"), Button).PerformClick()
                                        End Sub, failure)
                 Assert.Null(failure)
@@ -147,11 +152,12 @@ Public Class PracticePrefsIssue52Tests
                             shown = String.Join("|", CType(Member(form, "chkSSNDup"), CheckBox).CheckState, CType(Member(form, "txtCustomStatusBarText"), Control).Text,
                                                 CType(Member(form, "chkBillEncDiags"), CheckBox).CheckState, CType(Member(form, "txtBillFrequency"), Control).Text,
                                                 CType(Member(form, "chkShowVisitNumber"), CheckBox).CheckState, CType(Member(form, "txtStateUD1"), Control).Text,
-                                                CallByName(Member(form, "cboStmtAging"), "ListIndex", CallType.Get))
+                                                CallByName(Member(form, "cboStmtAging"), "ListIndex", CallType.Get), CType(Member(form, "txtStmtCountPercent"), Control).Text,
+                                                CType(Member(form, "_chkState_10"), CheckBox).CheckState, CType(Member(form, "_chkState_12"), CheckBox).CheckState)
                             CType(Member(form, "cmdCancel"), Button).PerformClick()
                         End Sub, failure)
                 Assert.Null(failure)
-                Assert.Equal("Checked|Issue 52 Bar|Checked|7|Checked|Issue 52 Line|1", shown)
+                Assert.Equal("Checked|Issue 52 Bar|Checked|7|Checked|Issue 52 Line|1|25.00%|Checked|Checked", shown)
             Finally
                 Clean(s)
             End Try
