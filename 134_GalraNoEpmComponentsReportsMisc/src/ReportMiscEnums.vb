@@ -11,7 +11,7 @@ Public Enum ListItemType
     dbReportAgencyPracticeProviders = 154
     dbReportAgencyProviders = 155
     dbReportAllDenialCodes = 156
-    dbReportAllDenialReasonCodes = 157
+    dbReportAllDenialReasonCodes = ReportTempTbls.mmReasonCodesTransTempTbl
     dbReportAllLibraries = 158
     dbReportAllergyType = ReportTempTbls.mmAllergyTypesTempTbl
     dbReportAuthLetterCode = 159
@@ -35,7 +35,7 @@ Public Enum ListItemType
     dbReportDenialActionCode = 173
     dbReportDenialCodes = 174
     dbReportDenialLetterCode = 175
-    dbReportDenialReasonCodes = 176
+    dbReportDenialReasonCodes = ReportTempTbls.mmReasonCodesTempTbl
     dbReportDepartments = ReportTempTbls.mmDepartmentTempTbl
     dbReportDiagCodeMap1 = 177
     dbReportDiagCodeMap2 = 178

@@ -104,9 +104,9 @@ Public Enum epmFilterTypes As Byte
     BrcMiscLetters = 19
     BrcReports = 52
     BrcReviewEvent = 53
-    CpReasonCodes = 219
-    CreatorFilter = 220
-    DenReasonCodes = 221
+    CpReasonCodes = 49
+    CreatorFilter = 26
+    DenReasonCodes = 45
     EobCommentLibraries = 47
     EobPrintLibraries = 46
     EobTranCommentLibraries = 51
