@@ -28,7 +28,7 @@ Partial Public Class frmRptDesigner
     ''' <summary>Statement types; 134 ReportSQL.</summary>
     Private Enum SQLFilter As Byte
         PayerSQL = Global.GalraNo.Epm.Components.Reports.Misc.ReportSQL.mmReportEncounterPayerSQL
-        ClaimInvoice = Global.GalraNo.Epm.Components.Reports.Misc.ReportSQL.mmReportInvoiceSQL
+        ClaimInvoice = Global.GalraNo.Epm.Components.Reports.Misc.ReportSQL.mmReportAgingInvoiceSQL
         AgingSQL = Global.GalraNo.Epm.Components.Reports.Misc.ReportSQL.mmReportAgingSQL
         ContractSQL = Global.GalraNo.Epm.Components.Reports.Misc.ReportSQL.mmReportGetContractInfo
         CashSQL = 201
