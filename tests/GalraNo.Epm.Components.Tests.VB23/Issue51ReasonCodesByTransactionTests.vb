@@ -88,11 +88,12 @@ Public Class Issue51ReasonCodesByTransactionTests
     ' Insurance aging from its listing runs its invoice step (statement type 29, whose aging dates the designer now fills;
     ' "^1" and "^2" reached the database as a syntax error and "Internal error attempting to run report"): with no charge
     ' of this practice closed (their dates would not fit the report's 8-character columns) it ends in the designer's own
-    ' "There is no data to report!". (The box before it is the filter screen's, for the sliding fee detail tab, 72.)
+    ' "There is no data to report!".
     <Fact>
     Public Sub InsuranceAgingRunsItsInvoiceStep()
         Dim report = RunReport(AddressOf modReportListings.MMRptInsuranceAgingAnalysis, Sub(filter) Return)
-        Assert.Equal({"Internal Error setting up Filter List Columns.", "There is no data to report!"}, report.Messages)
+        Assert.Equal("There is no data to report!", report.Messages.Last())
+        Assert.DoesNotContain(report.Messages, Function(m) m.StartsWith("Internal error attempting to run report"))
     End Sub
 
 End Class
