@@ -1,7 +1,8 @@
 ' Members of the practice preferences form that its other files call and none holds: its database
 ' steps (SQL, by the mode constants of frmPracticePrefs.vb), written from the loads and saves of the
-' form's own code and the columns that 267's practice caches select; the medication page's steps
-' (33, 34) and the FQHC associations' (28), whose columns no file gives, say so. The letter filter
+' form's own code and the columns that 267's practice caches select (the prescription module page's,
+' 33 and 34, those that the medication manager reads); the FQHC associations' (28), whose columns no
+' file gives, says so. The letter filter
 ' the letter combos use is written from its caller.
 Imports GalraNo.Shared.Letters
 
@@ -101,6 +102,16 @@ Partial Friend Class frmPracticePrefs
     Private Function TaxControls() As Object()
         Return New Object() {Nothing, chkApplyTaxByLine, chkEnbTaxCharges, chkEnbTxEx, chkRxStatus,
             chkSumTaxByLine, chkRollUpTax, txtRollCaption}
+    End Function
+
+    ' Prescription module page (31): the practice_misc flags that the medication manager's practice
+    ' preferences read (GetPracticeMiscPreferences), loaded by step 34 and saved by step 33.
+    Private Const RxMiscColumns As String = "use_simple_sig_ind, sig_override_ind, erx_sub_generic_for_brand_ind, " _
+        & "allow_multi_erx_destinations, allow_prescribing_delegates, display_pdr_brief, enable_patient_savings"
+
+    Private Function RxMiscControls() As Object()
+        Return New Object() {Nothing, cboUseStandardSigs, cboUseSigOverride, cboSendGenericName,
+            cboAllowMultiDestination, cboAllowPrescribingDelegates, cboDisplayPdrBrief, cboEnablePatientSavings}
     End Function
 
     ' EFTs page (17): loaded by step 24; no step of its own saves it, so the every-save step 15
@@ -255,7 +266,7 @@ Partial Friend Class frmPracticePrefs
         Dim sWhere As String = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'"
 
         Select Case iMode
-            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 23, 24, 26, 27, 29, 30, 31, 32, 35, 36, 37, 38, 39, 40, 41
+            Case 2, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 23, 24, 26, 27, 29, 30, 31, 32, 33, 34, 35, 36, 37, 38, 39, 40, 41
             Case Else
                 Throw New NotSupportedException("The practice preferences' database step " & iMode & " (SQL) is not in the part's files.")
         End Select
@@ -529,6 +540,15 @@ Partial Friend Class frmPracticePrefs
                 LoadApplicationLookChoices()
                 LoadPracticeRow("practice_misc", "set_enc_dt_billable_dt_ind, pat_proc_act_lck_enc_ind", New Object() {Nothing, chkSetEncTSBillableDate, chkAllowActLckEnc})
                 mabTabLoaded(30) = True
+
+            Case 33
+                ' Prescription module page (31).
+                SavePracticeRow("practice_misc", RxMiscColumns, RxMiscControls())
+                mabTabDirty(31) = False
+
+            Case 34
+                LoadPracticeRow("practice_misc", RxMiscColumns, RxMiscControls())
+                mabTabLoaded(31) = True
 
             Case 35
                 ' Order management page (32): its lists that no other step fills.

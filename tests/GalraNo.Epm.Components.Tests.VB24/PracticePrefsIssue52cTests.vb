@@ -1,0 +1,44 @@
+Imports System.Reflection
+
+' Issue 52 follow-up: the practice preferences' prescription module page (31), loaded by step 34 and saved by
+' step 33 to the practice_misc flags that the medication manager reads. The screen is opened and driven with
+' PracticePrefsIssue52Tests' own helpers (Open, ShowPage, Member), on the test's own practice.
+Public Class PracticePrefsIssue52cTests
+
+    Private Const UserId As Integer = 95941
+    Private Const PracticeId As String = "9594"
+    Private Const EnterpriseId As String = "95941"
+
+    Private Shared Function Helper(ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return GetType(PracticePrefsIssue52Tests).GetMethod(name, BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, args)
+    End Function
+
+    ' The job: a flag of the page checked and saved by OK is in the practice's row and shown on reopen.
+    <Fact>
+    Public Sub PrescriptionModuleFlagIsSavedAndShownAgain()
+        Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
+            s.Open()
+            s.Exec("INSERT INTO gperms (group_id, seqno, info) VALUES (@p0, 5, @p1)", UserId, New String("_"c, 250))
+            Dim args = New Object() {s, New Action(Of Form)(Sub(form)
+                                                                 Helper("ShowPage", form, 31)
+                                                                 CType(Helper("Member", form, "cboUseSigOverride"), CheckBox).CheckState = CheckState.Checked
+                                                                 CType(Helper("Member", form, "cmdOK"), Button).PerformClick()
+                                                             End Sub), Nothing}
+            Dim messages = CType(Helper("Open", args), List(Of String))
+            Assert.Null(args(2))
+            Assert.Equal("", String.Join(" / ", messages))
+            Assert.Equal("Y", s.Value("SELECT sig_override_ind FROM practice_misc WHERE practice_id = @p0", PracticeId))
+
+            Dim shown As CheckState = CheckState.Indeterminate
+            args = New Object() {s, New Action(Of Form)(Sub(form)
+                                                             Helper("ShowPage", form, 31)
+                                                             shown = CType(Helper("Member", form, "cboUseSigOverride"), CheckBox).CheckState
+                                                             CType(Helper("Member", form, "cmdCancel"), Button).PerformClick()
+                                                         End Sub), Nothing}
+            Helper("Open", args)
+            Assert.Null(args(2))
+            Assert.Equal(CheckState.Checked, shown)
+        End Using
+    End Sub
+
+End Class
