@@ -29,25 +29,25 @@ Public Class PracticePrefsIssue52cTests
             s.Exec("INSERT INTO practice_as (row_id, practice_id) VALUES ('f5940000-0000-0000-0000-000000000001', @p0)", PracticeId)
             s.Open()
             Try
-            Dim args = New Object() {s, New Action(Of Form)(Sub(form)
-                                                                 Helper("ShowPage", form, 31)
-                                                                 CType(Helper("Member", form, "cboUseSigOverride"), CheckBox).CheckState = CheckState.Checked
-                                                                 CType(Helper("Member", form, "cmdOK"), Button).PerformClick()
-                                                             End Sub), Nothing}
-            Dim messages = CType(Helper("Open", args), List(Of String))
-            Assert.Null(args(2))
-            Assert.Equal("", String.Join(" / ", messages))
-            Assert.Equal("Y", s.Value("SELECT sig_override_ind FROM practice_misc WHERE practice_id = @p0", PracticeId))
+                Dim args = New Object() {s, New Action(Of Form)(Sub(form)
+                                                                     Helper("ShowPage", form, 31)
+                                                                     CType(Helper("Member", form, "cboUseSigOverride"), CheckBox).CheckState = CheckState.Checked
+                                                                     CType(Helper("Member", form, "cmdOK"), Button).PerformClick()
+                                                                 End Sub), Nothing}
+                Dim messages = CType(Helper("Open", args), List(Of String))
+                Assert.Null(args(2))
+                Assert.Equal("", String.Join(" / ", messages))
+                Assert.Equal("Y", s.Value("SELECT sig_override_ind FROM practice_misc WHERE practice_id = @p0", PracticeId))
 
-            Dim shown As CheckState = CheckState.Indeterminate
-            args = New Object() {s, New Action(Of Form)(Sub(form)
-                                                             Helper("ShowPage", form, 31)
-                                                             shown = CType(Helper("Member", form, "cboUseSigOverride"), CheckBox).CheckState
-                                                             CType(Helper("Member", form, "cmdCancel"), Button).PerformClick()
-                                                         End Sub), Nothing}
-            Helper("Open", args)
-            Assert.Null(args(2))
-            Assert.Equal(CheckState.Checked, shown)
+                Dim shown As CheckState = CheckState.Indeterminate
+                args = New Object() {s, New Action(Of Form)(Sub(form)
+                                                                 Helper("ShowPage", form, 31)
+                                                                 shown = CType(Helper("Member", form, "cboUseSigOverride"), CheckBox).CheckState
+                                                                 CType(Helper("Member", form, "cmdCancel"), Button).PerformClick()
+                                                             End Sub), Nothing}
+                Helper("Open", args)
+                Assert.Null(args(2))
+                Assert.Equal(CheckState.Checked, shown)
             Finally
                 For Each t In PrefTables
                     s.Exec("DELETE FROM " & t & " WHERE practice_id = @p0", PracticeId)
