@@ -423,8 +423,8 @@ Partial Public Class MITAREXReportMisc
 				' Composite key (practice_id, user_id, type). The order of the columns in this
 				' list is the column order of the index.
 				ObjectsArray(1).Sql = mcODBC.CreateIndexConversion(True, True) & " XPK" & sName & " ON " & sName & "(practice_id, user_id, type)"
-			' Six user-based list types share a single nullable int user_id column.
-			Case ListItemType.dbReportCollectionUsers, ListItemType.dbReportInsOfficeMgrs, ListItemType.dbReportMrktOfficeMgrs, ListItemType.dbReportMgrLeads, ListItemType.dbReportMkrtMgrLeads, ListItemType.dbReportUserOfficeMgrs
+			' Eight user-based list types (with the report filters' Creator and Created By users) share a single nullable int user_id column.
+			Case ListItemType.dbReportCollectionUsers, ListItemType.dbReportInsOfficeMgrs, ListItemType.dbReportMrktOfficeMgrs, ListItemType.dbReportMgrLeads, ListItemType.dbReportMkrtMgrLeads, ListItemType.dbReportUserOfficeMgrs, ReportTempTbls.mmUserNameTempTbl, ReportTempTbls.mmCreatedByTempTbl
 				ObjectsArray(1).Sql = mcODBC.CreateTempTableConversion(sName, Nothing) & " (user_id int null)" & mcODBC.CreateTempTableOnCommitPreserveRows()
 				ReturnValue = mcMisc.Process(mcODBC.DBExecManyTS(ObjectsArray, False, False))
 				If mcODBC IsNot Nothing AndAlso mcODBCRS IsNot Nothing AndAlso mcODBC.DBServer <> mcODBCRS.DBServer AndAlso mcODBCRS.DBName <> vbNullString Then

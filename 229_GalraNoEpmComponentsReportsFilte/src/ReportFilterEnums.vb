@@ -110,7 +110,7 @@ Public Enum epmFilterTypes As Byte
     EobCommentLibraries = 47
     EobPrintLibraries = 46
     EobTranCommentLibraries = 51
-    FinancialAssistCodes = 225
+    FinancialAssistCodes = 72
     GuarantorFilter = 226
     PayPrCodeFrom = 227
     PrintPrevLibraries = 14
