@@ -78,9 +78,9 @@ Friend Enum TempTableType
     PatListOne = 43
     PatListTwo = 44
     DiagCodes = 40
-    UserVisits = 68
+    UserVisits = 26
     ServiceItems = 23
-    SlidingFeeActionLog = 50
+    SlidingFeeActionLog = 72
     ListThree = 92
     ListFour = 93
     DListOne = 104
