@@ -68,12 +68,10 @@ namespace GalraNo.PatientPortal.Screens2.Tests
             List<string> opened = PortalHost.Run(s =>
             {
                 s.ImportTemplate(AssignmentId);
+                // The list as the window shows it once opened (the host's timer may close it before a handler added now runs).
                 Form import = Application.OpenForms.Cast<Form>().Single(f => f.GetType().Name == "frmImportPatientTemplate2");
-                import.FormClosing += delegate
-                {
-                    ListView list = (ListView)import.GetType().GetField("m_lvTemplatesInSet", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(import);
-                    listed = list.Items.Cast<ListViewItem>().Skip(1).Select(item => item.Text).ToList();
-                };
+                ListView list = (ListView)import.GetType().GetField("m_lvTemplatesInSet", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(import);
+                listed = list.Items.Cast<ListViewItem>().Skip(1).Select(item => item.Text).ToList();
             });
 
             Assert.Equal(new[] { "portalB form 1" }, listed);
