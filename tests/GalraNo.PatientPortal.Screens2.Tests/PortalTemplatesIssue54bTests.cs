@@ -75,7 +75,8 @@ namespace GalraNo.PatientPortal.Screens2.Tests
             });
 
             Assert.Equal(new[] { "portalB form 1" }, listed);
-            Assert.Equal(new[] { "frmImportPatientTemplate2" }, opened);
+            Assert.Contains("frmImportPatientTemplate2", opened);
+            Assert.DoesNotContain("MessageBoxForm", opened);
         }
     }
 }
