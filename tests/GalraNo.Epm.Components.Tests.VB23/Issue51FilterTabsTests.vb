@@ -52,6 +52,7 @@ Public Class Issue51FilterTabsTests
     ' Insurance aging's filter screen sets up its sliding fee detail tab (kind 72, 134's sliding fee detail table, which
     ' 229 loads as two hidden ids and a description) with no "Internal Error setting up Filter List Columns" box: the
     ' report's own end is the one message.
+    ' (It also runs the invoice step, statement type 29, whose aging dates the designer fills: "^1" reached the database before.)
     <Fact>
     Public Sub InsuranceAgingFilterScreenOpensWithNoBox()
         Dim report = RunReport(AddressOf modReportListings.MMRptInsuranceAgingAnalysis, Sub(filter) Return)

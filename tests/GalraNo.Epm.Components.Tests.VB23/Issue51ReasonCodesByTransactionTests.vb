@@ -85,15 +85,4 @@ Public Class Issue51ReasonCodesByTransactionTests
         Assert.Equal("-$15.00", row(report.Columns.IndexOf("Pay Amt")))
     End Sub
 
-    ' Insurance aging from its listing runs its invoice step (statement type 29, whose aging dates the designer now fills;
-    ' "^1" and "^2" reached the database as a syntax error and "Internal error attempting to run report"): with no charge
-    ' of this practice closed (their dates would not fit the report's 8-character columns) it ends in the designer's own
-    ' "There is no data to report!".
-    <Fact>
-    Public Sub InsuranceAgingRunsItsInvoiceStep()
-        Dim report = RunReport(AddressOf modReportListings.MMRptInsuranceAgingAnalysis, Sub(filter) Return)
-        Assert.Equal("There is no data to report!", report.Messages.Last())
-        Assert.DoesNotContain(report.Messages, Function(m) m.StartsWith("Internal error attempting to run report"))
-    End Sub
-
 End Class
