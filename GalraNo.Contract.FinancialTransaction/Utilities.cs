@@ -6,10 +6,10 @@ namespace GalraNo.Contract.FinancialTransaction
     /// <summary>Conversions the data access and engines share: dates as statement text, empty ids.</summary>
     public static class Utilities
     {
-        /// <summary>The date as yyyy-MM-dd HH:mm:ss.fff text; null where there is none (DateTime.MinValue).</summary>
+        /// <summary>The date as yyyyMMdd text, as the EPM's date columns hold it; null where there is none (DateTime.MinValue).</summary>
         public static string FormatDateToString(DateTime date)
         {
-            return date == DateTime.MinValue ? null : date.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture);
+            return date == DateTime.MinValue ? null : date.ToString("yyyyMMdd", CultureInfo.InvariantCulture);
         }
 
         public static string FormatDateToString(DateTime? date)

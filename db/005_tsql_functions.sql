@@ -161,6 +161,8 @@ CREATE OR REPLACE FUNCTION datename(part text, d timestamp) RETURNS text LANGUAG
     SELECT CASE tsql_datepart_name(part) WHEN 'month' THEN trim(to_char(d, 'Month')) WHEN 'weekday' THEN trim(to_char(d, 'Day'))
         ELSE datepart(part, d)::text END
 $$;
+-- The name of a day kept as text (charges' and transactions' dates, yyyymmdd).
+CREATE OR REPLACE FUNCTION datename(part text, d text) RETURNS text LANGUAGE sql IMMUTABLE STRICT AS 'SELECT datename(part, d::timestamp)';
 CREATE OR REPLACE FUNCTION year(timestamp) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS 'SELECT extract(year FROM $1)::integer';
 CREATE OR REPLACE FUNCTION month(timestamp) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS 'SELECT extract(month FROM $1)::integer';
 CREATE OR REPLACE FUNCTION day(timestamp) RETURNS integer LANGUAGE sql IMMUTABLE STRICT AS 'SELECT extract(day FROM $1)::integer';

@@ -33,7 +33,7 @@ CREATE OR REPLACE FUNCTION ng_express_load_charges(pi_exclude_trans_filter varch
     pi_charge_filter varchar DEFAULT NULL, pi_include_unposted_trans varchar DEFAULT NULL,
     pi_practice_id varchar DEFAULT NULL, pi_acct_id varchar DEFAULT NULL, pi_wip_enc_only varchar DEFAULT NULL)
     RETURNS TABLE (charge_id uuid, service_item_id varchar, description varchar, cpt4_code_id varchar, amt numeric,
-        source_id uuid, begin_date_of_service timestamp, seq_nbr smallint, source_type varchar, link_id uuid,
+        source_id uuid, begin_date_of_service varchar, seq_nbr smallint, source_type varchar, link_id uuid,
         created_by_name varchar, create_timestamp timestamp, modified_by_name varchar, modify_timestamp timestamp,
         row_timestamp timestamp, cob1_amt numeric, cob2_amt numeric, cob3_amt numeric, pat_amt numeric,
         rendering_id uuid, rendering_name varchar, source_nbr integer, source_status varchar,

@@ -41,12 +41,15 @@ psql_su "-c \"DROP DATABASE IF EXISTS $DB\""
 psql_su "-c \"CREATE DATABASE $DB OWNER $DBUSER\""
 
 # What only the server's owner may make in the database: SQL Server converts a string assigned to a
-# uniqueidentifier column (the reports' work tables take ids that other tables keep as text), as these casts do.
+# uniqueidentifier column (the reports' work tables take ids that other tables keep as text), and a ccyymmdd date
+# assigned to a datetime column (work tables whose dates are datetime), as these casts do.
 su postgres -c "psql -p $PORT -d $DB -v ON_ERROR_STOP=1 -q" <<SQL
 CREATE EXTENSION IF NOT EXISTS citext;
 CREATE CAST (varchar AS uuid) WITH INOUT AS ASSIGNMENT;
 CREATE CAST (text AS uuid) WITH INOUT AS ASSIGNMENT;
 CREATE CAST (citext AS uuid) WITH INOUT AS ASSIGNMENT;
+CREATE CAST (varchar AS timestamp) WITH INOUT AS ASSIGNMENT;
+CREATE CAST (text AS timestamp) WITH INOUT AS ASSIGNMENT;
 SQL
 
 # The DSN (system-wide): driver from /etc/odbcinst.ini.

@@ -99,7 +99,7 @@ Public Class Issue51GeneralReportsTests
         Dim encounter = "e" & New String(CChar(CStr(n)), 7) & "-0000-0000-0000-000000009451"
         Exec("INSERT INTO person (enterprise_id, practice_id, person_id, person_nbr, last_name, first_name) VALUES (@p0, @p1, @p2, '9451', 'Payer', @p3)", Enterprise, Practice, New Guid(person), first)
         Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, last_statement_date) VALUES (@p0, @p1, @p2, 'B', @p3, @p4)", New Guid(encounter), Practice, 94510 + n, New Guid(person), stmtDate)
-        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, '99213', 75, '2025-02-10', 'U')",
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, '99213', 75, '20250210', 'U')",
              New Guid("f" & New String(CChar(CStr(n)), 7) & "-0000-0000-0000-000000009451"), Practice, New Guid(encounter), New Guid(person), New Guid(provider))
     End Sub
 

@@ -22,11 +22,11 @@ Public Class Issue51AgingDateDefaultTests
         Exec("INSERT INTO payer_mstr (payer_id, payer_name, delete_ind) VALUES (@p0, 'Best Care', 'N')", Best)
         Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, billable_timestamp, rendering_provider_id, cob1_payer_id, billable_ind) VALUES (@p0, @p1, 959101, 'B', @p2, '2025-03-05 09:00', @p3, @p4, 'Y')",
              Visit, Practice, Cora, UCase(Gamma), New Guid(Best))
-        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, amt, pat_amt, begin_date_of_service, closing_date, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 100, 0, '2025-03-05', '2025-03-05', 'U')",
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, amt, pat_amt, begin_date_of_service, closing_date, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 100, 0, '20250305', '20250305', 'U')",
              New Guid(Charge), Practice, New Guid(Visit), New Guid(Cora), New Guid(Gamma))
         Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, batch_nbr, batch_date, person_id, payer_id, tran_date, type, tran_amt, source, post_ind, post_date, closing_date, tracking_desc_40, created_by) " &
              "VALUES (@p0, @p1, @p2, 'V', '0001', @p3, @p4, @p5, @p3, 'C', -60, 'T', 'Y', @p3, @p3, 'Tran 1', 9591)",
-             New Guid(Payment), Practice, New Guid(Visit), CDate("2025-03-10"), New Guid(Cora), New Guid(Best))
+             New Guid(Payment), Practice, New Guid(Visit), "20250310", New Guid(Cora), New Guid(Best))
         Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, paid_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', -60, 'Y')",
              New Guid(Payment), New Guid(Charge), Practice, New Guid(Visit))
         Session(Practice, Enterprise)

@@ -24,10 +24,10 @@ Public Class Issue51AllColumnsTests
         Exec("INSERT INTO payer_mstr (payer_id, payer_name, delete_ind) VALUES (@p0, 'Acme Health', 'N')", Acme)
         Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, guar_id, guar_type, billable_timestamp, cob1_payer_id, billable_ind) VALUES (@p0, @p1, 957501, 'B', @p2, @p3, 'P', '2025-03-05 09:00', @p4, 'Y')",
              Visit, Practice, Cora, New Guid(Cora), New Guid(Acme))
-        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, amt, pat_amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, 100, 0, '2025-03-05', 'U')",
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, amt, pat_amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, 100, 0, '20250305', 'U')",
              New Guid(Charge), Practice, New Guid(Visit), New Guid(Cora))
         Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, batch_nbr, batch_date, person_id, payer_id, tran_date, type, tran_amt, source, post_ind, post_date, closing_date, tracking_desc_40, created_by) " &
-             "VALUES (@p0, @p1, @p2, 'V', '0001', '2025-03-10', @p3, @p4, '2025-03-10', 'C', -60, 'T', 'Y', '2025-03-10', '2025-03-10', 'Tran 1', 9575)",
+             "VALUES (@p0, @p1, @p2, 'V', '0001', '20250310', @p3, @p4, '20250310', 'C', -60, 'T', 'Y', '20250310', '20250310', 'Tran 1', 9575)",
              New Guid(Payment), Practice, New Guid(Visit), New Guid(Cora), New Guid(Acme))
         Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, paid_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', -60, 'Y')",
              New Guid(Payment), New Guid(Charge), Practice, New Guid(Visit))

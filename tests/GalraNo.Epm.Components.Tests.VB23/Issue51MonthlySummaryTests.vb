@@ -26,18 +26,18 @@ Public Class Issue51MonthlySummaryTests
         Exec("INSERT INTO provider_mstr (provider_id, description, last_name, first_name, delete_ind) VALUES (@p0, 'Dr Gamma', 'Gamma', 'Gil', 'N'), (@p1, 'Dr Delta', 'Delta', 'Dee', 'N')", Gamma, Delta)
         Exec("INSERT INTO payer_mstr (payer_id, payer_name, delete_ind) VALUES (@p0, 'Acme Health', 'N'), (@p1, 'Best Care', 'N')", Acme, Best)
         Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, delete_ind) VALUES (@p0, 'Insurance Payment 9563', 'C', 'N'), (@p1, 'Writeoff 9563', 'A', 'N')", New Guid(InsPayment), New Guid(Writeoff))
-        For Each e In {New Object() {1, Gamma, Acme, "2025-03-05", 100D}, New Object() {2, Delta, Best, "2025-03-06", 80D}, New Object() {3, Gamma, Acme, "2025-04-02", 50D}}
+        For Each e In {New Object() {1, Gamma, Acme, "20250305", 100D}, New Object() {2, Delta, Best, "20250306", 80D}, New Object() {3, Gamma, Acme, "20250402", 50D}}
             Dim n = CInt(e(0))
             Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, rendering_provider_id, cob1_payer_id, billable_timestamp) VALUES (@p0, @p1, @p2, 'B', @p3, @p4, @p5, @p6)",
-                 Id("e", n), Practice, 956300 + n, New Guid(Cora), UCase(CStr(e(1))), New Guid(CStr(e(2))), CDate(e(3)))
+                 Id("e", n), Practice, 956300 + n, New Guid(Cora), UCase(CStr(e(1))), New Guid(CStr(e(2))), CStr(e(3)))
             Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, quantity, amt, pat_amt, status, begin_date_of_service, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'OV1', 1, @p5, 0, 'U', @p6, @p6)",
-                 Id("f", n), Practice, Id("e", n), New Guid(Cora), New Guid(CStr(e(1))), e(4), CDate(e(3)))
+                 Id("f", n), Practice, Id("e", n), New Guid(Cora), New Guid(CStr(e(1))), e(4), CStr(e(3)))
         Next
-        For Each t In {New Object() {1, 1, "C", InsPayment, Acme, "2025-03-10", -60D}, New Object() {2, 1, "A", Writeoff, Acme, "2025-03-11", -15D},
-                       New Object() {3, 1, "C", InsPayment, Acme, "2025-04-10", -10D}, New Object() {4, 2, "C", InsPayment, Best, "2025-03-12", -30D}}
+        For Each t In {New Object() {1, 1, "C", InsPayment, Acme, "20250310", -60D}, New Object() {2, 1, "A", Writeoff, Acme, "20250311", -15D},
+                       New Object() {3, 1, "C", InsPayment, Acme, "20250410", -10D}, New Object() {4, 2, "C", InsPayment, Best, "20250312", -30D}}
             Dim n = CInt(t(1))
             Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_code_id, tran_amt, post_ind, post_date, tran_date, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, @p5, @p6, @p7, 'Y', @p8, @p8, @p8)",
-                 Id("9", CInt(t(0))), Practice, Id("e", n), New Guid(Cora), New Guid(CStr(t(4))), t(2), New Guid(CStr(t(3))), t(6), CDate(t(5)))
+                 Id("9", CInt(t(0))), Practice, Id("e", n), New Guid(Cora), New Guid(CStr(t(4))), t(2), New Guid(CStr(t(3))), t(6), CStr(t(5)))
             Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, " & If(CStr(t(2)) = "A", "adj_amt", "paid_amt") & ", post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
                  Id("9", CInt(t(0))), Id("f", n), Practice, Id("e", n), t(6))
         Next
@@ -132,7 +132,7 @@ Public Class Issue51MonthlySummaryTests
     ' each under its type and code with its count (the payment once) and amount.
     <Fact>
     Public Sub TransactionDetailByPrimaryPayerNarrowedByPostDatesAndAPickedPayer()
-        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, quantity, amt, pat_amt, status, begin_date_of_service, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'OV2', 1, 20, 0, 'U', '2025-03-05', '2025-03-05')",
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, quantity, amt, pat_amt, status, begin_date_of_service, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'OV2', 1, 20, 0, 'U', '20250305', '20250305')",
              Id("f", 5), Practice, Id("e", 1), New Guid(Cora), New Guid(Gamma))
         Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, paid_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', -5, 'Y')", Id("9", 1), Id("f", 5), Practice, Id("e", 1))
         Dim report = RunReport(AddressOf modReportListings.MMRptMonthlyTransDetailPrimaryPayer, MarchAndTab(13), dialog:=Pick(Acme))

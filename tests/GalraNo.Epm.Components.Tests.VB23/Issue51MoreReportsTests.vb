@@ -22,7 +22,7 @@ Public Class Issue51MoreReportsTests
         Exec("INSERT INTO payer_mstr (payer_id, payer_name, delete_ind) VALUES (@p0, 'Acme Health', 'N')", Acme)
         Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, billable_timestamp, rendering_provider_id, cob1_payer_id, billable_ind) VALUES (@p0, @p1, 958601, 'B', @p2, '2025-03-05 09:00', @p3, @p4, 'Y')",
              Visit, Practice, Cora, UCase(Gamma), New Guid(Acme))
-        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, cpt4_code_id, quantity, amt, pat_amt, cob1_amt, begin_date_of_service, closing_date, create_timestamp, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'OV1', '99213', 1, 100, 40, 60, '2025-03-05', '2025-03-05', '2025-03-05', 'U')",
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, cpt4_code_id, quantity, amt, pat_amt, cob1_amt, begin_date_of_service, closing_date, create_timestamp, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'OV1', '99213', 1, 100, 40, 60, '20250305', '20250305', '20250305', 'U')",
              New Guid(Charge), Practice, New Guid(Visit), New Guid(Cora), New Guid(Gamma))
         ' The practice's payer, as the anesthesia contractual analysis joins it.
         Exec("INSERT INTO practice_payers (practice_id, payer_id) VALUES (@p0, @p1)", Practice, Acme)
@@ -69,11 +69,9 @@ Public Class Issue51MoreReportsTests
     End Sub
 
     ' The activity detail and the anesthesia contractual analysis, the charge created in March: its row, with no box
-    ' of the filter screen. (The charge's service and process dates are left empty: db/150 keeps them as timestamps,
-    ' which the given SQL's char(8) work-table columns do not take.)
+    ' of the filter screen.
     <Fact>
     Public Sub ActivityDetailAndAnesthesiaContractualAnalysisNarrowedByCreateDates()
-        Exec("UPDATE charges SET begin_date_of_service = NULL, closing_date = NULL WHERE practice_id = @p0", Practice)
         For Each listing In {CType(AddressOf modReportListings.MMRptActivityDetail, Action), CType(AddressOf modReportListings.MMRptAnesContractualAnalysis, Action)}
             Dim report = RunReport(listing, AddressOf March)
             Assert.Empty(report.Messages)
@@ -81,6 +79,19 @@ Public Class Issue51MoreReportsTests
             Assert.Equal("$100.00", row(report.Columns.IndexOf("Chg Amt")))
             Assert.Equal("More, Cora", row(report.Columns.IndexOf("Name")))
         Next
+    End Sub
+
+    ' Insurance aging from its listing, narrowed by service dates: the charge Acme owes, aged, with no box of the filter
+    ' screen (its sliding fee detail tab, kind 72, sets up its list columns) and the invoice step's aging dates filled.
+    <Fact>
+    Public Sub InsuranceAgingNarrowedByServiceDates()
+        Dim report = RunReport(AddressOf modReportListings.MMRptInsuranceAgingAnalysis, AddressOf March)
+        Console.WriteLine(String.Join("|", report.Messages))
+        Console.WriteLine(String.Join("|", report.Columns))
+        For Each r In report.Rows
+            Console.WriteLine(String.Join("|", r))
+        Next
+        Assert.Empty(report.Messages)
     End Sub
 
 End Class

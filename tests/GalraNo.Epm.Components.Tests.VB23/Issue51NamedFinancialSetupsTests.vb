@@ -49,18 +49,18 @@ Public Class Issue51NamedFinancialSetupsTests
     Private Sub Charge(ByVal n As Integer, ByVal provider As String, ByVal serviceDate As String, ByVal amount As Decimal)
         Dim encounter = New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511")
         Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, location_id, rendering_provider_id, billable_timestamp) VALUES (@p0, @p1, @p2, 'B', @p3, @p4, @p5, @p6)",
-             encounter, Practice, 951100 + n, New Guid(Cora), New Guid(North), UCase(provider), CDate(serviceDate))
+             encounter, Practice, 951100 + n, New Guid(Cora), New Guid(North), UCase(provider), CStr(serviceDate))
         Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, location_id, rendering_id, service_item_id, cpt4_code_id, quantity, amt, pat_amt, status, begin_date_of_service, closing_date, created_by) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, @p5, 'OV1', '99213', 1, @p6, @p6, 'U', @p7, @p7, @p8)",
-             New Guid("f" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, encounter, New Guid(Cora), New Guid(North), New Guid(provider), amount, CDate(serviceDate), CInt(Practice))
+             New Guid("f" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, encounter, New Guid(Cora), New Guid(North), New Guid(provider), amount, CStr(serviceDate), CInt(Practice))
     End Sub
 
     ' My Daily Charges: the charges the signed-on user entered today (the report's default date range), not another
     ' user's of today nor the user's of another day.
     <Fact>
     Public Sub MyDailyChargesListsTheUsersChargesEnteredToday()
-        Charge(1, Gamma, "2025-03-10", 100D)
-        Charge(2, Gamma, "2025-03-12", 80D)
-        Charge(3, Gamma, "2025-03-15", 60D)
+        Charge(1, Gamma, "20250310", 100D)
+        Charge(2, Gamma, "20250312", 80D)
+        Charge(3, Gamma, "20250315", 60D)
         Exec("UPDATE charges SET create_timestamp = CASE WHEN amt = 60 THEN now() - interval '2 days' ELSE now() END, created_by = CASE WHEN amt = 80 THEN 1 ELSE created_by END WHERE practice_id = @p0", Practice)
         Dim report = RunReport(Sub() modReportListings.MMRptCharges("MyDailyCharges"), Sub(filter)
                                                                                         End Sub)
@@ -70,8 +70,8 @@ Public Class Issue51NamedFinancialSetupsTests
 
     ''' <summary>Encounters billed to a primary payer, each with a charge whose insurance owes the amount given.</summary>
     Private Sub InsuranceOwes()
-        For Each e In {New Object() {4, Acme, "2025-03-10", 70D}, New Object() {5, Acme, "2025-03-20", 30D},
-                       New Object() {6, Best, "2025-03-15", 50D}, New Object() {7, Acme, "2025-04-02", 90D}}
+        For Each e In {New Object() {4, Acme, "20250310", 70D}, New Object() {5, Acme, "20250320", 30D},
+                       New Object() {6, Best, "20250315", 50D}, New Object() {7, Acme, "20250402", 90D}}
             Dim n = CInt(e(0))
             Charge(n, Gamma, CStr(e(2)), 100D)
             Exec("UPDATE charges SET cob1_amt = @p0, pat_amt = 100 - @p0 WHERE source_id = @p1", e(3), New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"))
@@ -82,7 +82,7 @@ Public Class Issue51NamedFinancialSetupsTests
     ''' <summary>A posted payment of the payer on the encounter of that number, posted on the date given.</summary>
     Private Sub Payment(ByVal n As Integer, ByVal payer As String, ByVal postDate As String, ByVal amount As Decimal)
         Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_code_id, tran_amt, post_ind, post_date, tran_date, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'C', @p5, @p6, 'Y', @p7, @p7, @p7)",
-             New Guid("9" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), New Guid(Cora), New Guid(payer), New Guid(InsPayment), amount, CDate(postDate))
+             New Guid("9" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), New Guid(Cora), New Guid(payer), New Guid(InsPayment), amount, CStr(postDate))
         Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, paid_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
              New Guid("9" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), New Guid("f" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), Practice, New Guid("e" & New String(CStr(n)(0), 7) & "-0000-0000-0000-000000009511"), amount)
     End Sub
@@ -145,9 +145,9 @@ Public Class Issue51NamedFinancialSetupsTests
     ' and Dr Gamma's April charge stay out), with its location, patient and service item.
     <Fact>
     Public Sub ChargesNarrowedByServiceDatesAndAPickedProvider()
-        Charge(1, Gamma, "2025-03-10", 100D)
-        Charge(2, Delta, "2025-03-12", 80D)
-        Charge(3, Gamma, "2025-04-20", 60D)
+        Charge(1, Gamma, "20250310", 100D)
+        Charge(2, Delta, "20250312", 80D)
+        Charge(3, Gamma, "20250420", 60D)
         Dim report = RunReport(Sub() modReportListings.MMRptCharges(),
                                Sub(filter)
                                    DateRange(filter, 0, "03/01/2025", "03/31/2025")
@@ -204,11 +204,11 @@ Public Class Issue51NamedFinancialSetupsTests
     Public Sub MonthlyTransactionDetailNarrowedByPostDatesAndAPickedPayer()
         Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, delete_ind) VALUES (@p0, 'Insurance Payment 9511', 'C', 'N')", New Guid(InsPayment))
         For n As Integer = 1 To 3
-            Charge(n, Gamma, "2025-03-0" & n, 100D)
+            Charge(n, Gamma, "2025030" & n, 100D)
         Next
-        Payment(1, Acme, "2025-03-11", -60D)
-        Payment(2, Best, "2025-03-12", -40D)
-        Payment(3, Acme, "2025-04-05", -20D)
+        Payment(1, Acme, "20250311", -60D)
+        Payment(2, Best, "20250312", -40D)
+        Payment(3, Acme, "20250405", -20D)
         Dim report = RunReport(AddressOf modReportListings.MMRptMonthlyTransDetail,
                                Sub(filter)
                                    DateRange(filter, 0, "03/01/2025", "03/31/2025")
@@ -227,12 +227,12 @@ Public Class Issue51NamedFinancialSetupsTests
     ''' on 04/05, after the as-of date), Dr Delta's of 03/12 and Dr Gamma's of 04/10 (processed after the as-of date).</summary>
     Private Sub AgedCharges()
         Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, delete_ind) VALUES (@p0, 'Insurance Payment 9511', 'C', 'N')", New Guid(InsPayment))
-        Charge(1, Gamma, "2025-03-10", 100D)
-        Charge(2, Delta, "2025-03-12", 50D)
-        Charge(3, Gamma, "2025-01-15", 80D)
-        Charge(4, Gamma, "2025-04-10", 70D)
-        Payment(1, Acme, "2025-03-20", -60D)
-        Payment(3, Acme, "2025-04-05", -80D)
+        Charge(1, Gamma, "20250310", 100D)
+        Charge(2, Delta, "20250312", 50D)
+        Charge(3, Gamma, "20250115", 80D)
+        Charge(4, Gamma, "20250410", 70D)
+        Payment(1, Acme, "20250320", -60D)
+        Payment(3, Acme, "20250405", -80D)
     End Sub
 
     ' Aging by line item: as of 03/31/2025 and Dr Gamma picked, the 03/10 charge's 40.00 left is 21 days old (0-30) and
@@ -274,12 +274,12 @@ Public Class Issue51NamedFinancialSetupsTests
     ''' 20.00 paid by hand on 04/05), Dr Delta's of 03/12 and Dr Gamma's of 04/10.</summary>
     Private Sub ServiceItems()
         Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, delete_ind) VALUES (@p0, 'Insurance Payment 9511', 'C', 'N')", New Guid(InsPayment))
-        Charge(1, Gamma, "2025-03-10", 100D)
-        Charge(2, Delta, "2025-03-12", 50D)
-        Charge(3, Gamma, "2025-03-15", 60D)
-        Charge(4, Gamma, "2025-04-10", 70D)
-        Payment(1, Acme, "2025-03-20", -60D)
-        Payment(3, Acme, "2025-04-05", -20D)
+        Charge(1, Gamma, "20250310", 100D)
+        Charge(2, Delta, "20250312", 50D)
+        Charge(3, Gamma, "20250315", 60D)
+        Charge(4, Gamma, "20250410", 70D)
+        Payment(1, Acme, "20250320", -60D)
+        Payment(3, Acme, "20250405", -20D)
         Exec("UPDATE transactions SET source = CASE WHEN tran_amt = -60 THEN 'ERA' ELSE 'Manual' END WHERE practice_id = @p0", Practice)
     End Sub
 
@@ -396,13 +396,13 @@ Public Class Issue51NamedFinancialSetupsTests
     <Fact>
     Public Sub ContractualAnalysisNarrowedByServiceDatesAndAPickedPayer()
         Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, delete_ind) VALUES (@p0, 'Insurance Payment 9511', 'C', 'N')", New Guid(InsPayment))
-        For Each e In {New Object() {1, Acme, "2025-03-10"}, New Object() {2, Best, "2025-03-12"}, New Object() {3, Acme, "2025-04-02"}}
+        For Each e In {New Object() {1, Acme, "20250310"}, New Object() {2, Best, "20250312"}, New Object() {3, Acme, "20250402"}}
             Charge(CInt(e(0)), Gamma, CStr(e(2)), 100D)
             Exec("UPDATE patient_encounter SET cob1_payer_id = @p0 WHERE enc_nbr = @p1", New Guid(CStr(e(1))), 951100 + CInt(e(0)))
             Payment(CInt(e(0)), CStr(e(1)), CStr(e(2)), -60D)
         Next
         Exec("UPDATE trans_detail SET allowed_amt = 80 WHERE practice_id = @p0", Practice)
-        Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, payer_id, type, tran_amt, post_ind, post_date, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, 'A', -20, 'Y', '2025-03-21', '2025-03-21')",
+        Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, payer_id, type, tran_amt, post_ind, post_date, closing_date) VALUES (@p0, @p1, @p2, 'V', @p3, 'A', -20, 'Y', '20250321', '20250321')",
              New Guid("8" & New String("1"c, 7) & "-0000-0000-0000-000000009511"), Practice, New Guid("e1111111-0000-0000-0000-000000009511"), New Guid(Acme))
         Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, adj_amt, post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', -20, 'Y')",
              New Guid("8" & New String("1"c, 7) & "-0000-0000-0000-000000009511"), New Guid("f1111111-0000-0000-0000-000000009511"), Practice, New Guid("e1111111-0000-0000-0000-000000009511"))
@@ -425,11 +425,11 @@ Public Class Issue51NamedFinancialSetupsTests
     ' logged, narrowed by a column's own filter to encounter 951103's, held with its status.
     <Fact>
     Public Sub AnesthesiaConcurrencyAuditLogNarrowedByAColumnsOwnFilter()
-        Charge(1, Gamma, "2025-03-10", 100D)
-        Charge(3, Gamma, "2025-03-15", 60D)
+        Charge(1, Gamma, "20250310", 100D)
+        Charge(3, Gamma, "20250315", 60D)
         Exec("INSERT INTO ac_audit_log (practice_id, charge_id, audit_pass_ind, audit_hold_ind, audit_status, old_amt, unit_price, contract_allwd_amt, create_timestamp, created_by) VALUES " &
-             "(@p0, 'f1111111-0000-0000-0000-000000009511', 'Y', 'N', 'Passed', 100, 100, 90, '2025-03-11', @p1), " &
-             "(@p0, 'f3333333-0000-0000-0000-000000009511', 'N', 'Y', 'Concurrent with encounter 951101', 75, 60, 50, '2025-03-16', @p1)", Practice, CInt(Practice))
+             "(@p0, 'f1111111-0000-0000-0000-000000009511', 'Y', 'N', 'Passed', 100, 100, 90, '20250311', @p1), " &
+             "(@p0, 'f3333333-0000-0000-0000-000000009511', 'N', 'Y', 'Concurrent with encounter 951101', 75, 60, 50, '20250316', @p1)", Practice, CInt(Practice))
         Dim report = RunReport(AddressOf modReportListings.MMRptAnesthesiaConcurrencyAuditLog,
                                Sub(filter) ColumnFilter(filter, "Encounter", "Equals", "951103"))
         Assert.Empty(report.Messages)

@@ -27,19 +27,19 @@ Public Class Issue51ReasonPayerCollectionTests
              Visit, Practice, Cora, UCase(Gamma), New Guid(Acme))
         ' Charge 1 is Dr Gamma's, charge 2 Dr Delta's, both of the one encounter.
         For Each c In {New Object() {"1", Gamma, 100}, New Object() {"2", Delta, 80}}
-            Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, amt, pat_amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, @p5, 0, '2025-03-05', 'U')",
+            Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, amt, pat_amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, @p5, 0, '20250305', 'U')",
                  New Guid("f" & New String(CStr(c(0))(0), 7) & "-0000-0000-0000-000000009544"), Practice, New Guid(Visit), New Guid(Cora), New Guid(CStr(c(1))), c(2))
         Next
         ' Payment 1, adjustment 4 and refund 7 (March, on Dr Gamma's charge) are the ones the filters leave: payment 2,
         ' adjustment 5 and refund 8 are on Dr Delta's charge, payment 3, adjustment 6 and refund 9 are posted in April.
-        For Each p In {New Object() {"1", "1", "2025-03-10", -60, "C"}, New Object() {"2", "2", "2025-03-12", -30, "C"}, New Object() {"3", "1", "2025-04-20", -10, "C"},
-                       New Object() {"4", "1", "2025-03-11", -15, "A"}, New Object() {"5", "2", "2025-03-12", -5, "A"}, New Object() {"6", "1", "2025-04-21", -2, "A"},
-                       New Object() {"7", "1", "2025-03-13", 20, "R"}, New Object() {"8", "2", "2025-03-13", 7, "R"}, New Object() {"9", "1", "2025-04-22", 3, "R"}}
+        For Each p In {New Object() {"1", "1", "20250310", -60, "C"}, New Object() {"2", "2", "20250312", -30, "C"}, New Object() {"3", "1", "20250420", -10, "C"},
+                       New Object() {"4", "1", "20250311", -15, "A"}, New Object() {"5", "2", "20250312", -5, "A"}, New Object() {"6", "1", "20250421", -2, "A"},
+                       New Object() {"7", "1", "20250313", 20, "R"}, New Object() {"8", "2", "20250313", 7, "R"}, New Object() {"9", "1", "20250422", 3, "R"}}
             Dim n = CStr(p(0))
             Dim trans = New Guid("d" & New String(n(0), 7) & "-0000-0000-0000-000000009544")
             Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, batch_nbr, batch_date, person_id, payer_id, tran_date, type, tran_amt, source, post_ind, post_date, closing_date, tracking_desc_40, created_by) " &
                  "VALUES (@p0, @p1, @p2, 'V', '0001', @p3, @p4, @p5, @p3, @p8, @p6, 'T', 'Y', @p3, @p3, @p7, 9544)",
-                 trans, Practice, New Guid(Visit), CDate(p(2)), New Guid(Cora), New Guid(Best), p(3), "Tran " & n, p(4))
+                 trans, Practice, New Guid(Visit), CStr(p(2)), New Guid(Cora), New Guid(Best), p(3), "Tran " & n, p(4))
             Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, " & If(CStr(p(4)) = "A", "adj_amt", "paid_amt") & ", post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
                  trans, New Guid("f" & New String(CStr(p(1))(0), 7) & "-0000-0000-0000-000000009544"), Practice, New Guid(Visit), p(3))
         Next
@@ -159,7 +159,7 @@ Public Class Issue51ReasonPayerCollectionTests
     ' payment 1 and refund 7 (the line items of his charge processed by then) under their types, as the payer's amounts.
     <Fact>
     Public Sub ReceivableAnalysisByTypeAsOfADateAndAPickedRenderingProvider()
-        Exec("UPDATE charges SET closing_date = '2025-03-05' WHERE practice_id = @p0", Practice)
+        Exec("UPDATE charges SET closing_date = '20250305' WHERE practice_id = @p0", Practice)
         Dim report = RunReport(Sub() modReportListings.MMRptCollectionReceivable(False, "TYPE"),
                                Sub(filter)
                                    AsOf(filter, "03/31/2025")

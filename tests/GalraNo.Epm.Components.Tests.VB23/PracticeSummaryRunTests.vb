@@ -12,8 +12,8 @@ Public Class PracticeSummaryRunTests
         Clean()
         Dim today = Date.Today
         Dim older = today.AddMonths(-2)
-        Exec("INSERT INTO charges (practice_id, charge_id, amt, closing_date) VALUES (@p0, 'c1111111-0000-0000-0000-000000009475', 100.00, @p1), (@p0, 'c2222222-0000-0000-0000-000000009475', 500.00, @p2)", Practice, today, older)
-        Exec("INSERT INTO transactions (trans_id, practice_id, type, closing_date) VALUES ('a1111111-0000-0000-0000-000000009475', @p0, 'C', @p1), ('a2222222-0000-0000-0000-000000009475', @p0, 'A', @p1), ('a3333333-0000-0000-0000-000000009475', @p0, 'C', @p2), ('a4444444-0000-0000-0000-000000009475', @p0, 'R', @p2)", Practice, today, older)
+        Exec("INSERT INTO charges (practice_id, charge_id, amt, closing_date) VALUES (@p0, 'c1111111-0000-0000-0000-000000009475', 100.00, @p1), (@p0, 'c2222222-0000-0000-0000-000000009475', 500.00, @p2)", Practice, today.ToString("yyyyMMdd"), older.ToString("yyyyMMdd"))
+        Exec("INSERT INTO transactions (trans_id, practice_id, type, closing_date) VALUES ('a1111111-0000-0000-0000-000000009475', @p0, 'C', @p1), ('a2222222-0000-0000-0000-000000009475', @p0, 'A', @p1), ('a3333333-0000-0000-0000-000000009475', @p0, 'C', @p2), ('a4444444-0000-0000-0000-000000009475', @p0, 'R', @p2)", Practice, today.ToString("yyyyMMdd"), older.ToString("yyyyMMdd"))
         Exec("INSERT INTO trans_detail (trans_id, practice_id, paid_amt, adj_amt, post_ind) VALUES ('a1111111-0000-0000-0000-000000009475', @p0, -60.00, NULL, 'Y'), ('a2222222-0000-0000-0000-000000009475', @p0, NULL, -15.00, 'Y'), ('a3333333-0000-0000-0000-000000009475', @p0, -400.00, NULL, 'Y'), ('a4444444-0000-0000-0000-000000009475', @p0, NULL, -20.00, 'Y')", Practice)
         Session(Practice, "94705")
     End Sub
