@@ -14,6 +14,11 @@ ALTER TABLE sig_events ADD COLUMN IF NOT EXISTS source1_id varchar(36);
 ALTER TABLE sig_events ADD COLUMN IF NOT EXISTS source4_id varchar(36);
 ALTER TABLE sig_events ADD COLUMN IF NOT EXISTS create_timestamp_tz integer;
 ALTER TABLE sig_events ADD COLUMN IF NOT EXISTS row_timestamp timestamp DEFAULT now();
+-- What the significant events reports (082, 022) read: the kind of source and the last change.
+ALTER TABLE sig_events ADD COLUMN IF NOT EXISTS event_source_type integer;
+ALTER TABLE sig_events ADD COLUMN IF NOT EXISTS modified_by integer;
+ALTER TABLE sig_events ADD COLUMN IF NOT EXISTS modify_timestamp timestamp;
+ALTER TABLE sig_events ADD COLUMN IF NOT EXISTS modify_timestamp_tz integer;
 
 CREATE OR REPLACE FUNCTION ng_add_sig_events(pi_practice_id varchar, pi_enterprise_id varchar, pi_sig_event_id varchar,
     pi_source1_id varchar, pi_source2_id varchar, pi_source3_id varchar, pi_source4_id varchar, pi_event_source_type integer,
@@ -27,7 +32,7 @@ BEGIN
             AND a.sig_id = pi_sig_id::varchar AND a.active_ind = 'N') THEN
         RETURN;
     END IF;
-    INSERT INTO sig_events (sig_event_id, practice_id, enterprise_id, source1_id, source2_id, source3_id, source4_id, source_type, sig_id,
+    INSERT INTO sig_events (sig_event_id, practice_id, enterprise_id, source1_id, source2_id, source3_id, source4_id, event_source_type, sig_id,
         sig_msg, pre_mod, post_mod, created_by, group_id, create_timestamp, create_timestamp_tz)
     VALUES (pi_sig_event_id, pi_practice_id, pi_enterprise_id, CASE WHEN length(pi_source1_id) > 1 THEN pi_source1_id END,
         CASE WHEN length(pi_source2_id) > 1 THEN pi_source2_id END, CASE WHEN length(pi_source3_id) > 1 THEN pi_source3_id END,

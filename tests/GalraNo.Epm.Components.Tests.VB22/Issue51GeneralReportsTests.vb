@@ -3,7 +3,8 @@ Imports GalraNo.Epm.Shared
 
 ' General reports (082) from 129's listings through the filter screen (229) to the designer's rows (010), issue 51:
 ' the tasks listing as the menu calls it, narrowed by its due date range and a task type picked on its tab; the general statements listing narrowed by its statement date range and a rendering provider picked on its tab; the
-' person employers listing of a session whose association no person lookup has set yet.
+' person employers listing of a session whose association no person lookup has set yet; the significant events listing
+' narrowed by its create date range.
 Public Class Issue51GeneralReportsTests
     Implements IDisposable
 
@@ -21,6 +22,7 @@ Public Class Issue51GeneralReportsTests
     End Sub
 
     Private Sub Clean()
+        Exec("DELETE FROM sig_events WHERE practice_id = @p0", Practice)
         Exec("DELETE FROM person_employers WHERE employer_id = 'b1111111-0000-0000-0000-000000009451'")
         Exec("DELETE FROM employer_mstr WHERE employer_id = 'b1111111-0000-0000-0000-000000009451'")
         Exec("DELETE FROM person_association_xref WHERE person_id IN (SELECT person_id FROM person WHERE practice_id = @p0)", Practice)
@@ -153,6 +155,22 @@ Public Class Issue51GeneralReportsTests
         Dim report = RunReport(Sub() modReportListings.MMRptPersonEmployers(), Sub(filter) AllColumns(filter))
         Assert.Empty(report.Messages)
         Assert.Equal({"Wes Worker"}, report.Column("Emloyee Name"))
+    End Sub
+
+    ' Significant events from 129's listing, narrowed by the create dates of 2025: Ann's chart event of a person source
+    ' (kind 4) with its creator and source described, not Ben's of 2024.
+    <Fact>
+    Public Sub SignificantEventsNarrowedByCreateDates()
+        For Each p In {New String() {"c1111111-0000-0000-0000-000000009451", "Ann", "2025-03-05 10:00"}, New String() {"c2222222-0000-0000-0000-000000009451", "Ben", "2024-03-05 10:00"}}
+            Exec("INSERT INTO person (enterprise_id, practice_id, person_id, person_nbr, last_name, first_name) VALUES (@p0, @p1, @p2, '9451', 'Event', @p3)", Enterprise, Practice, p(0), p(1))
+            Exec("INSERT INTO sig_events (practice_id, enterprise_id, source1_id, event_source_type, sig_id, sig_msg, created_by, create_timestamp) VALUES (@p0, @p1, @p2, 4, 1, 'Chart Created', @p3, @p4)",
+                 Practice, Enterprise, p(0), CInt(Practice), DateTime.Parse(p(2)))
+        Next
+        Dim report = RunReport(Sub() modReportListings.MMRptSigEvents(), Sub(filter) DateRange(filter, "01/01/2025", "12/31/2025"))
+        Assert.Empty(report.Messages)
+        Assert.Equal({"Ann Event"}, report.Column("Name"))
+        Assert.Equal({"Person"}, report.Column("Src Type"))
+        Assert.Equal({"Reporter, Rita"}, report.Column("Created By"))
     End Sub
 
 End Class
