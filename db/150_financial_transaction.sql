@@ -1,6 +1,7 @@
 -- Financial transactions (036 data access, 114 engines): charges, the patient procedures they come from,
 -- transactions and their detail lines (payments and adjustments against a charge), tax rate log.
--- Dates (service, posting, closing) are ccyymmdd text, as the EPM's SQL compares and copies them; timestamps are timestamps.
+-- Dates (service, batch, posting, closing) are ccyymmdd text, as the EPM's SQL compares and copies them; a transaction's
+-- tran_date and the timestamps are times.
 -- isnull: the SQL Server function the balance queries call.
 CREATE OR REPLACE FUNCTION isnull(anycompatible, anycompatible) RETURNS anycompatible LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1, $2)';
 CREATE TABLE IF NOT EXISTS charges (
@@ -214,7 +215,7 @@ CREATE TABLE IF NOT EXISTS transactions (
     person_id                    uuid,
     insured_person_id            uuid,
     payer_id                     uuid,
-    tran_date                    varchar(8),
+    tran_date                    timestamp,
     type                         varchar,
     tran_amt                     numeric(19,2),
     tran_code_id                 uuid,
