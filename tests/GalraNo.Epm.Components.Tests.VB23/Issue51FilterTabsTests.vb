@@ -1,9 +1,8 @@
 Imports GalraNo.Epm.Shared
 
 ' Issue 51: filter tabs of the report filter screen (229) and their tables (134), from 129's listings to the designer's
-' rows (010), on rows of this class's practice: two unposted payments of Cora's billed to Acme with reason code 45, one
-' created by the session's user (Reporter, user id 9599) and one by Other (959901). (Their dates stay empty: db/ keeps
-' them as timestamps, which the report's 8-character work-table columns do not take.)
+' rows (010), on rows of this class's practice: two unposted payments of Cora's of 03/10/2025 billed to Acme with reason
+' code 45, one created by the session's user (Reporter, user id 9599) and one by Other (959901).
 Public Class Issue51FilterTabsTests
     Implements IDisposable
 
@@ -26,8 +25,8 @@ Public Class Issue51FilterTabsTests
         Exec("INSERT INTO reason_code_mstr (reason_code_id, library_id, reazon_code, description, reason_code_type) VALUES (@p1, @p0, '45', 'Charge exceeds fee schedule', 'D')", New Guid(Library), New Guid(Code45))
         For Each t In {New Object() {"1", CInt(Practice)}, New Object() {"2", Other}}
             Dim trans = New Guid("d" & New String(CStr(t(0))(0), 7) & "-0000-0000-0000-000000009599")
-            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_amt, source, post_ind, tracking_desc_40, created_by) " &
-                 "VALUES (@p0, @p1, @p2, 'V', @p2, @p3, 'C', -15, '`', 'N', @p4, @p5)", trans, Practice, New Guid(Cora), New Guid(Acme), "Pay " & CStr(t(0)), t(1))
+            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_amt, source, post_ind, tracking_desc_40, created_by, tran_date, batch_date, post_date) " &
+                 "VALUES (@p0, @p1, @p2, 'V', @p2, @p3, 'C', -15, '`', 'N', @p4, @p5, '20250310', '20250310', '20250310')", trans, Practice, New Guid(Cora), New Guid(Acme), "Pay " & CStr(t(0)), t(1))
             Exec("INSERT INTO reason_code_links (trans_id, practice_id, reason_code_id, reason_code_type, library_id) VALUES (@p0, @p1, @p2, 'T', @p3)", trans, Practice, New Guid(Code45), New Guid(Library))
         Next
         Session(Practice, Enterprise)
@@ -47,17 +46,6 @@ Public Class Issue51FilterTabsTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Clean()
         EndSession(Practice, Enterprise)
-    End Sub
-
-    ' Insurance aging's filter screen sets up its sliding fee detail tab (kind 72, 134's sliding fee detail table, which
-    ' 229 loads as two hidden ids and a description) with no "Internal Error setting up Filter List Columns" box: the
-    ' report's own end is the one message.
-    ' (It also runs the invoice step, statement type 29, whose aging dates the designer fills: "^1" reached the database before.)
-    <Fact>
-    Public Sub InsuranceAgingFilterScreenOpensWithNoBox()
-        Dim report = RunReport(AddressOf modReportListings.MMRptInsuranceAgingAnalysis, Sub(filter) Return)
-        Assert.True(report.FilterShown)
-        Assert.Equal({"There is no data to report!"}, report.Messages.ToArray())
     End Sub
 
     ' Unposted payments with reason codes by transaction, narrowed by the session's user picked on the Creator tab (kind

@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Shared
 
 ' Issue 51: the financial reports (243) that still stopped once every setup was written, each from 129's listing through
-' the filter screen (229) to the designer's rows (010), on rows of this class's practice, narrowed by a date range:
-' one charge of Dr Gamma's of 03/05/2025, created that day, on an encounter of Cora's billed to Acme.
+' the filter screen (229) to the designer's rows (010), on rows of this class's practice, narrowed by dates: one
+' charge of Dr Gamma's of 03/05/2025, created that day, on an encounter of Cora's billed to Acme (her plan, its first payer).
 Public Class Issue51MoreReportsTests
     Implements IDisposable
 
@@ -13,6 +13,7 @@ Public Class Issue51MoreReportsTests
     Private Const Acme As String = "b1111111-0000-0000-0000-000000009586"
     Private Const Visit As String = "e1111111-0000-0000-0000-000000009586"
     Private Const Charge As String = "f1111111-0000-0000-0000-000000009586"
+    Private Const Plan As String = "d1111111-0000-0000-0000-000000009586"
 
     Public Sub New()
         Clean()
@@ -24,13 +25,16 @@ Public Class Issue51MoreReportsTests
              Visit, Practice, Cora, UCase(Gamma), New Guid(Acme))
         Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, cpt4_code_id, quantity, amt, pat_amt, cob1_amt, begin_date_of_service, closing_date, create_timestamp, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'OV1', '99213', 1, 100, 40, 60, '20250305', '20250305', '20250305', 'U')",
              New Guid(Charge), Practice, New Guid(Visit), New Guid(Cora), New Guid(Gamma))
+        ' Cora's plan with Acme, the encounter's first payer (the aging's charge inserts join it by its cob).
+        Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Acme Health', '1', @p3, 'Y', 'POL9586')", Plan, Cora, Acme, Practice)
+        Exec("INSERT INTO encounter_payer (practice_id, enc_id, person_payer_id, payer_id, insured_person_id, person_id, cob) VALUES (@p0, @p1, @p2, @p3, @p4, @p4, 1)", Practice, Visit, Plan, Acme, Cora)
         ' The practice's payer, as the anesthesia contractual analysis joins it.
         Exec("INSERT INTO practice_payers (practice_id, payer_id) VALUES (@p0, @p1)", Practice, Acme)
         Session(Practice, Enterprise)
     End Sub
 
     Private Sub Clean()
-        For Each table In {"practice_payers", "charges", "patient_encounter", "patient", "person"}
+        For Each table In {"practice_payers", "encounter_payer", "person_payer", "charges", "patient_encounter", "patient", "person"}
             Exec("DELETE FROM " & table & " WHERE practice_id = @p0", Practice)
         Next
         Exec("DELETE FROM provider_mstr WHERE provider_id = @p0", Gamma)
@@ -81,17 +85,25 @@ Public Class Issue51MoreReportsTests
         Next
     End Sub
 
-    ' Insurance aging from its listing, narrowed by service dates: the charge Acme owes, aged, with no box of the filter
-    ' screen (its sliding fee detail tab, kind 72, sets up its list columns) and the invoice step's aging dates filled.
+    ' Insurance aging from its listing as of 03/31/2025 (its process date, to which its ages run): the charge Acme
+    ' owes, 26 days old, in the first bucket with its amount, and no box of the filter screen (its sliding fee detail
+    ' tab, kind 72) or of the run (the invoice step's aging dates); a charge closed in April is not listed.
     <Fact>
-    Public Sub InsuranceAgingNarrowedByServiceDates()
-        Dim report = RunReport(AddressOf modReportListings.MMRptInsuranceAgingAnalysis, AddressOf March)
-        Console.WriteLine(String.Join("|", report.Messages))
-        Console.WriteLine(String.Join("|", report.Columns))
-        For Each r In report.Rows
-            Console.WriteLine(String.Join("|", r))
-        Next
+    Public Sub InsuranceAgingAsOfAProcessDate()
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, rendering_id, service_item_id, quantity, amt, pat_amt, cob1_amt, begin_date_of_service, closing_date, create_timestamp, status) VALUES (@p0, @p1, @p2, 'V', @p3, @p4, 'OV2', 1, 80, 0, 80, '20250410', '20250410', '20250410', 'U')",
+             New Guid("f2222222-0000-0000-0000-000000009586"), Practice, New Guid(Visit), New Guid(Cora), New Guid(Gamma))
+        Dim report = RunReport(AddressOf modReportListings.MMRptInsuranceAgingAnalysis,
+                               Sub(filter)
+                                   Dim cbo As Object = CObj(filter).cboFilterSingleDate(0S)
+                                   For j As Integer = 0 To CInt(cbo.ListCount) - 1
+                                       If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
+                                   Next
+                                   CObj(filter).txtSingleDate(0S).CtlText = "03/31/2025"
+                               End Sub)
         Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Sv It")) <> "")
+        Assert.Equal({"OV1", "More, Cora", "1", "$100.00", "$100.00"},
+                     {"Sv It", "Pat Name", "COB", "0-30", "Ln Itm Amt"}.Select(Function(c) row(report.Columns.IndexOf(c))))
     End Sub
 
 End Class

@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Shared
 
 ' Issue 51: payments with reason codes by transaction (243 modRsnCodeByTran) from 129's listing through the filter
-' screen (229) to the designer's rows (010), on rows of this class's practice: two unposted payments of Cora's billed
-' to Acme, one with each reason code (their dates stay empty: the report copies them into 8-character columns).
+' screen (229) to the designer's rows (010), on rows of this class's practice: three unposted payments of Cora's billed
+' to Acme, of 03/10/2025 with reason code 45, of 03/12/2025 with reason code 2 and of 04/15/2025 with reason code 45.
 Public Class Issue51ReasonCodesByTransactionTests
     Implements IDisposable
 
@@ -23,10 +23,10 @@ Public Class Issue51ReasonCodesByTransactionTests
         Exec("INSERT INTO library_mstr (library_id, description, library_type) VALUES (@p0, 'Reasons 9597', 'RC')", New Guid(Library))
         Exec("INSERT INTO reason_code_mstr (reason_code_id, library_id, reazon_code, description, reason_code_type) VALUES " &
              "(@p1, @p0, '45', 'Charge exceeds fee schedule', 'D'), (@p2, @p0, '2', 'Coinsurance', 'D')", New Guid(Library), New Guid(Code45), New Guid(Code2))
-        For Each t In {New Object() {"1", -15, Code45}, New Object() {"2", -5, Code2}}
+        For Each t In {New Object() {"1", -15, Code45, "20250310"}, New Object() {"2", -5, Code2, "20250312"}, New Object() {"3", -20, Code45, "20250415"}}
             Dim trans = New Guid("d" & New String(CStr(t(0))(0), 7) & "-0000-0000-0000-000000009597")
-            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_amt, source, post_ind, tracking_desc_40) " &
-                 "VALUES (@p0, @p1, @p2, 'V', @p2, @p3, 'C', @p4, '~', 'N', @p5)", trans, Practice, New Guid(Cora), New Guid(Acme), t(1), "Pay " & CStr(t(0)))
+            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_amt, source, post_ind, tracking_desc_40, tran_date, batch_date, post_date) " &
+                 "VALUES (@p0, @p1, @p2, 'V', @p2, @p3, 'C', @p4, '~', 'N', @p5, @p6, @p6, @p6)", trans, Practice, New Guid(Cora), New Guid(Acme), t(1), "Pay " & CStr(t(0)), t(3))
             Exec("INSERT INTO reason_code_links (trans_id, practice_id, reason_code_id, reason_code_type, library_id) VALUES (@p0, @p1, @p2, 'T', @p3)", trans, Practice, t(2), Library)
         Next
         Session(Practice, Enterprise)
@@ -47,6 +47,17 @@ Public Class Issue51ReasonCodesByTransactionTests
         EndSession(Practice, Enterprise)
     End Sub
 
+    ''' <summary>Sets the filter screen's date filter of that index to a custom range.</summary>
+    Private Shared Sub DateRange(ByVal filter As Form, ByVal index As Short, ByVal from As String, ByVal [to] As String)
+        Dim f As Object = filter
+        Dim cbo As Object = f.cboFilterDate(index)
+        For j As Integer = 0 To CInt(cbo.ListCount) - 1
+            If CStr(cbo.List(j).Text) = "Custom Date" Then cbo.ListIndex = j
+        Next
+        f.txtFilterStartDate(index).CtlText = from
+        f.txtFilterEndDate(index).CtlText = [to]
+    End Sub
+
     ''' <summary>Clicks the list button of the filter screen's tab of the report's temp table of that type.</summary>
     Private Shared Sub OpenTab(ByVal filter As Form, ByVal tabType As Integer)
         Dim tables = CType(filter.GetType().GetField("macTempTbls", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(filter), Array)
@@ -60,13 +71,15 @@ Public Class Issue51ReasonCodesByTransactionTests
         Throw New InvalidOperationException("No tab of type " & tabType)
     End Sub
 
-    ' Unposted payments with reason code 45 picked on the filter screen's Reason Codes tab (which, with its Creator
-    ' tab, the screen sets up with no "Internal Error setting up Filter List Columns" box): the one payment with it.
+    ' Unposted payments of March 2025 (the screen's third date row, Tran Date, the one unposted transactions keep) with
+    ' reason code 45 picked on the filter screen's Reason Codes tab (which, with its Creator tab, the screen sets up with
+    ' no "Internal Error setting up Filter List Columns" box): the one payment of March with it, under its date.
     <Fact>
-    Public Sub PaymentsWithTransactionReasonCodesNarrowedByAPickedReasonCode()
+    Public Sub PaymentsWithTransactionReasonCodesNarrowedByTranDatesAndAPickedReasonCode()
         Dim report = RunReport(AddressOf modReportListings.MMRptPaymentsWithTransRsnCd,
                                Sub(filter)
                                    CObj(filter).optUnposted(0S).Checked = True
+                                   DateRange(filter, 2, "03/01/2025", "03/31/2025")
                                    OpenTab(filter, 45)
                                End Sub,
                                dialog:=Sub(search)
@@ -83,6 +96,7 @@ Public Class Issue51ReasonCodesByTransactionTests
         Assert.Equal("45", row(report.Columns.IndexOf("Rsn Cds/Remarks")))
         Assert.Equal("Charge exceeds fee schedule", row(report.Columns.IndexOf("Rsn Cds/Remarks Desc")))
         Assert.Equal("-$15.00", row(report.Columns.IndexOf("Pay Amt")))
+        Assert.Equal("03/10/25", row(report.Columns.IndexOf("Tran Dt")))
     End Sub
 
 End Class
