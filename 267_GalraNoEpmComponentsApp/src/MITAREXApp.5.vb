@@ -1610,6 +1610,6 @@ Public Enum FormatTypes
 	TrimTranNotes = 53
 	VendorNumber = 9
 	YNBoolean = 45
-	Zip = 75
+	Zip = 19
 	Zip5 = 75
 End Enum

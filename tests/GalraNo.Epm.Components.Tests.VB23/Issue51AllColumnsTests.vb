@@ -1,7 +1,7 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51, item 1a: the payments report and the transactions by encounter payer (243) from 129's listings with every
-' column of the filter screen ticked, the poverty columns among them, run to their rows.
+' Issue 51, item 1a: the payments report, the transactions by encounter payer and the activity detail (243) from 129's
+' listings with every column of the filter screen ticked, the poverty columns among them, run to their rows.
 Public Class Issue51AllColumnsTests
     Implements IDisposable
 
@@ -24,7 +24,7 @@ Public Class Issue51AllColumnsTests
         Exec("INSERT INTO payer_mstr (payer_id, payer_name, delete_ind) VALUES (@p0, 'Acme Health', 'N')", Acme)
         Exec("INSERT INTO patient_encounter (enc_id, practice_id, enc_nbr, enc_status, person_id, guar_id, guar_type, billable_timestamp, cob1_payer_id, billable_ind) VALUES (@p0, @p1, 957501, 'B', @p2, @p3, 'P', '2025-03-05 09:00', @p4, 'Y')",
              Visit, Practice, Cora, New Guid(Cora), New Guid(Acme))
-        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, amt, pat_amt, begin_date_of_service, status) VALUES (@p0, @p1, @p2, 'V', @p3, 100, 0, '20250305', 'U')",
+        Exec("INSERT INTO charges (charge_id, practice_id, source_id, source_type, person_id, amt, pat_amt, begin_date_of_service, create_timestamp, status) VALUES (@p0, @p1, @p2, 'V', @p3, 100, 0, '20250305', '20250305', 'U')",
              New Guid(Charge), Practice, New Guid(Visit), New Guid(Cora))
         Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, batch_nbr, batch_date, person_id, payer_id, tran_date, type, tran_amt, source, post_ind, post_date, closing_date, tracking_desc_40, created_by) " &
              "VALUES (@p0, @p1, @p2, 'V', '0001', '20250310', @p3, @p4, '20250310', 'C', -60, 'T', 'Y', '20250310', '20250310', 'Tran 1', 9575)",
@@ -77,6 +77,17 @@ Public Class Issue51AllColumnsTests
             Assert.Equal("150", row(report.Columns.IndexOf("Pct Poverty")))
             Assert.Equal("Fin5 Cat", row(report.Columns.IndexOf("Poverty Cat")))
         Next
+    End Sub
+
+    ' The activity detail, every column shown (the guarantor's and payers' one-field zips among them): the charge's row.
+    <Fact>
+    Public Sub ActivityDetailWithEveryColumn()
+        Dim report = RunReport(AddressOf modReportListings.MMRptActivityDetail, AddressOf AllColumnsInMarch)
+        Assert.Empty(report.Messages)
+        Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Name")) <> "")
+        Assert.Equal("Column, Cora", row(report.Columns.IndexOf("Name")))
+        Assert.Equal("03/05/2025", row(report.Columns.IndexOf("Dt of Svc")))
+        Assert.Equal("$100.00", row(report.Columns.IndexOf("Chg Amt")))
     End Sub
 
 End Class

@@ -25,8 +25,8 @@ Public Class Issue51FilterTabsTests
         Exec("INSERT INTO reason_code_mstr (reason_code_id, library_id, reazon_code, description, reason_code_type) VALUES (@p1, @p0, '45', 'Charge exceeds fee schedule', 'D')", New Guid(Library), New Guid(Code45))
         For Each t In {New Object() {"1", CInt(Practice)}, New Object() {"2", Other}}
             Dim trans = New Guid("d" & New String(CStr(t(0))(0), 7) & "-0000-0000-0000-000000009599")
-            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_amt, source, post_ind, tracking_desc_40, created_by, tran_date, batch_date, post_date) " &
-                 "VALUES (@p0, @p1, @p2, 'V', @p2, @p3, 'C', -15, '`', 'N', @p4, @p5, '20250310', '20250310', '20250310')", trans, Practice, New Guid(Cora), New Guid(Acme), "Pay " & CStr(t(0)), t(1))
+            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_amt, source, post_ind, tracking_desc_40, created_by, tran_date, batch_date) " &
+                 "VALUES (@p0, @p1, @p2, 'V', @p2, @p3, 'C', -15, '`', 'N', @p4, @p5, '20250310', '20250310')", trans, Practice, New Guid(Cora), New Guid(Acme), "Pay " & CStr(t(0)), t(1))
             Exec("INSERT INTO reason_code_links (trans_id, practice_id, reason_code_id, reason_code_type, library_id) VALUES (@p0, @p1, @p2, 'T', @p3)", trans, Practice, New Guid(Code45), New Guid(Library))
         Next
         Session(Practice, Enterprise)

@@ -25,8 +25,8 @@ Public Class Issue51ReasonCodesByTransactionTests
              "(@p1, @p0, '45', 'Charge exceeds fee schedule', 'D'), (@p2, @p0, '2', 'Coinsurance', 'D')", New Guid(Library), New Guid(Code45), New Guid(Code2))
         For Each t In {New Object() {"1", -15, Code45, "20250310"}, New Object() {"2", -5, Code2, "20250312"}, New Object() {"3", -20, Code45, "20250415"}}
             Dim trans = New Guid("d" & New String(CStr(t(0))(0), 7) & "-0000-0000-0000-000000009597")
-            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_amt, source, post_ind, tracking_desc_40, tran_date, batch_date, post_date) " &
-                 "VALUES (@p0, @p1, @p2, 'V', @p2, @p3, 'C', @p4, '~', 'N', @p5, @p6, @p6, @p6)", trans, Practice, New Guid(Cora), New Guid(Acme), t(1), "Pay " & CStr(t(0)), t(3))
+            Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, person_id, payer_id, type, tran_amt, source, post_ind, tracking_desc_40, tran_date, batch_date) " &
+                 "VALUES (@p0, @p1, @p2, 'V', @p2, @p3, 'C', @p4, '~', 'N', @p5, @p6, @p6)", trans, Practice, New Guid(Cora), New Guid(Acme), t(1), "Pay " & CStr(t(0)), t(3))
             Exec("INSERT INTO reason_code_links (trans_id, practice_id, reason_code_id, reason_code_type, library_id) VALUES (@p0, @p1, @p2, 'T', @p3)", trans, Practice, t(2), Library)
         Next
         Session(Practice, Enterprise)
