@@ -510,7 +510,7 @@ DeclError:
                         ' so this branch handles a single encounter id and the other branch builds
                         ' an IN list.
                         If InStr(1, sEncounterFilter, ",") = False Then
-                            .Where = .Where & " AND pe.enc_id = '" & Replace(sEncounterFilter, "'", "''") & "' "
+                            .Where = .Where & " AND pe.enc_id = " & EncounterIdList(sEncounterFilter) & " "
                         Else
                             .Where = .Where & " AND pe.enc_id IN (" & EncounterIdList(sEncounterFilter) & ") "
                         End If
@@ -560,7 +560,7 @@ DeclError:
 
                     If Len(sEncounterFilter) > 0 Then
                         If InStr(1, sEncounterFilter, ",") = False Then
-                            .Where = .Where & " AND pe.enc_id = '" & Replace(sEncounterFilter, "'", "''") & "' "
+                            .Where = .Where & " AND pe.enc_id = " & EncounterIdList(sEncounterFilter) & " "
                         Else
                             .Where = .Where & " AND pe.enc_id IN (" & EncounterIdList(sEncounterFilter) & ") "
                         End If
