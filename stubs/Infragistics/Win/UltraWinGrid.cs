@@ -1071,19 +1071,28 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 watchedSet = tb.Table.DataSet;
                 var tables = watchedSet != null ? watchedSet.Tables.Cast<DataTable>().ToList() : new List<DataTable> { tb.Table };
-                foreach (var t in tables)
-                {
-                    t.RowChanged += OnRowChanged; t.RowDeleted += OnRowChanged; t.TableCleared += OnTableCleared;
-                    t.Columns.CollectionChanged += OnSchemaChanged; t.ChildRelations.CollectionChanged += OnSchemaChanged;
-                    watchedTables.Add(t);
-                }
-                if (watchedSet != null) watchedSet.Relations.CollectionChanged += OnSchemaChanged;
+                foreach (var t in tables) WatchTable(t);
+                if (watchedSet != null) { watchedSet.Relations.CollectionChanged += OnSchemaChanged; watchedSet.Tables.CollectionChanged += OnTablesChanged; }
             }
             else if (binding is ListBinding lb && lb.List is IBindingList bl)
             {
                 watchedList = bl;
                 bl.ListChanged += OnListChanged;
             }
+        }
+
+        private void WatchTable(DataTable t)
+        {
+            t.RowChanged += OnRowChanged; t.RowDeleted += OnRowChanged; t.TableCleared += OnTableCleared;
+            t.Columns.CollectionChanged += OnSchemaChanged; t.ChildRelations.CollectionChanged += OnSchemaChanged;
+            watchedTables.Add(t);
+        }
+
+        // A table added to the bound data set later (a child band's) is watched too.
+        private void OnTablesChanged(object sender, CollectionChangeEventArgs e)
+        {
+            if (e.Action == CollectionChangeAction.Add && e.Element is DataTable t && !watchedTables.Contains(t)) WatchTable(t);
+            OnSchemaChanged(sender, e);
         }
 
         private void Unwatch()
@@ -1094,7 +1103,7 @@ namespace Infragistics.Win.UltraWinGrid
                 t.Columns.CollectionChanged -= OnSchemaChanged; t.ChildRelations.CollectionChanged -= OnSchemaChanged;
             }
             watchedTables.Clear();
-            if (watchedSet != null) watchedSet.Relations.CollectionChanged -= OnSchemaChanged;
+            if (watchedSet != null) { watchedSet.Relations.CollectionChanged -= OnSchemaChanged; watchedSet.Tables.CollectionChanged -= OnTablesChanged; }
             watchedSet = null;
             if (watchedList != null) watchedList.ListChanged -= OnListChanged;
             watchedList = null;
