@@ -1,11 +1,17 @@
 // Stands in for System.DirectoryServices' DirectoryEntry bind (Mono's NativeObject is not implemented): the entry
 // binds with its user name and password against the directory stand-in's file, ActiveDirectory.txt in the Windows
 // folder (WINDIR; /var/lib/galrano/windows where none is set), as described in
-// stubs/System.DirectoryServices.AccountManagement. Only the members that the sign-ons call (105, 110, 235).
+// stubs/System.DirectoryServices.AccountManagement; its properties and GUID are those of the file's object that the
+// path names (LDAP://<domain>/<distinguished name>, as a search result gives it). Only the members that the sign-ons
+// (105, 110, 235) and 235's directory search screens call.
 using System;
+using System.Collections;
 using System.IO;
 using System.Linq;
+using System.Net.NetworkInformation;
 using System.Runtime.InteropServices;
+using System.Security.Cryptography;
+using System.Text;
 
 namespace System.DirectoryServices
 {
@@ -46,8 +52,8 @@ namespace System.DirectoryServices
         public string Password { get; set; }
         public AuthenticationTypes AuthenticationType { get; set; }
 
-        /// <summary>The domain of the path (LDAP://domain/..., WinNT://domain).</summary>
-        private string Domain
+        /// <summary>The domain of the path (LDAP://domain/..., WinNT://domain); a path without one is the machine's domain.</summary>
+        internal string Domain
         {
             get
             {
@@ -55,7 +61,54 @@ namespace System.DirectoryServices
                 int scheme = path.IndexOf("://", StringComparison.Ordinal);
                 string rest = scheme < 0 ? path : path.Substring(scheme + 3);
                 int slash = rest.IndexOf('/');
-                return slash < 0 ? rest : rest.Substring(0, slash);
+                string domain = slash < 0 ? rest : rest.Substring(0, slash);
+                return domain.Length > 0 ? domain : IPGlobalProperties.GetIPGlobalProperties().DomainName;
+            }
+        }
+
+        /// <summary>The distinguished name of the path's object: what follows the domain, else the domain's own (DC=...).</summary>
+        private string DistinguishedName
+        {
+            get
+            {
+                string path = Path ?? string.Empty;
+                int scheme = path.IndexOf("://", StringComparison.Ordinal);
+                int slash = path.IndexOf('/', scheme < 0 ? 0 : scheme + 3);
+                return slash < 0 ? DirectoryObject.DomainName(Domain) : path.Substring(slash + 1);
+            }
+        }
+
+        /// <summary>The object of the file that the path names (none for the domain itself); binds first.</summary>
+        private DirectoryObject FileObject
+        {
+            get
+            {
+                object bound = NativeObject;
+                string dn = DistinguishedName;
+                if (string.Equals(dn, DirectoryObject.DomainName(Domain), StringComparison.OrdinalIgnoreCase))
+                    return null;
+                DirectoryObject found = DirectoryObject.Read().FirstOrDefault(o => string.Equals(o.Domain, Domain, StringComparison.OrdinalIgnoreCase)
+                    && string.Equals(o.DistinguishedName, dn, StringComparison.OrdinalIgnoreCase));
+                if (found == null)
+                    throw new COMException("There is no such object on the server.");
+                return found;
+            }
+        }
+
+        /// <summary>The object's attributes (none for the domain itself).</summary>
+        public PropertyCollection Properties
+        {
+            get { return new PropertyCollection(FileObject); }
+        }
+
+        /// <summary>The object's GUID as the provider writes it: its 16 bytes in hex, here taken from its distinguished name.</summary>
+        public string NativeGuid
+        {
+            get
+            {
+                DirectoryObject found = FileObject;
+                using (MD5 md5 = MD5.Create())
+                    return string.Concat(md5.ComputeHash(Encoding.UTF8.GetBytes((found == null ? DistinguishedName : found.DistinguishedName).ToLowerInvariant())).Select(b => b.ToString("x2")));
             }
         }
 
@@ -87,7 +140,7 @@ namespace System.DirectoryServices
             throw new COMException("Unknown name.");
         }
 
-        private static string[][] Directory()
+        internal static string[][] Directory()
         {
             string windows = Environment.GetEnvironmentVariable("WINDIR");
             if (string.IsNullOrEmpty(windows))
@@ -104,4 +157,42 @@ namespace System.DirectoryServices
         public void Dispose() { }
     }
 
+    /// <summary>The attributes of a directory object, by name (any case).</summary>
+    public class PropertyCollection
+    {
+        private readonly DirectoryObject m_object;
+
+        internal PropertyCollection(DirectoryObject directoryObject)
+        {
+            m_object = directoryObject;
+        }
+
+        public PropertyValueCollection this[string propertyName]
+        {
+            get { return new PropertyValueCollection(m_object == null ? new object[0] : m_object.Values(propertyName)); }
+        }
+    }
+
+    /// <summary>The values of one attribute.</summary>
+    public class PropertyValueCollection : CollectionBase
+    {
+        internal PropertyValueCollection(object[] values)
+        {
+            foreach (object value in values)
+                List.Add(value);
+        }
+
+        /// <summary>No value: null; one: that value; more: all of them.</summary>
+        public object Value
+        {
+            get
+            {
+                if (Count == 0)
+                    return null;
+                if (Count == 1)
+                    return List[0];
+                return InnerList.ToArray();
+            }
+        }
+    }
 }
