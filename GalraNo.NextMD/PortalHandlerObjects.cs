@@ -600,7 +600,37 @@ namespace GalraNo.GaldaRel.InstantMedicalHistory
 
 namespace GalraNo.GaldaRel.Medications
 {
-    [Serializable] public class PatientAlternatePharmacy : NGWebObject { }
+    /// <summary>
+    /// A pharmacy the patient gave on the portal (PATPHARM), kept with the site's pharmacies (table
+    /// pharmacy_definition), where a renewal request's alternate pharmacy id finds it with its address and phones.
+    /// </summary>
+    [Serializable]
+    public class PatientAlternatePharmacy : GalraNo.GaldaRel.Practice.PharmacyDefinition
+    {
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO pharmacy_definition (row_id, name, nx_practice_id, address_line1, city, state, zip, phone, alternate_phone, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @nx_practice_id, @address_line1, @city, @state, @zip, @phone, @alternate_phone, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE pharmacy_definition SET name = @Name, nx_practice_id = @nx_practice_id, address_line1 = @address_line1, city = @city, state = @state, zip = @zip, " +
+                "phone = @phone, alternate_phone = @alternate_phone, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE row_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@address_line1", AddressLine1 ?? string.Empty));
+            parms.Add(new SmartParam("@city", City ?? string.Empty));
+            parms.Add(new SmartParam("@state", State ?? string.Empty));
+            parms.Add(new SmartParam("@zip", Zip ?? string.Empty));
+            parms.Add(new SmartParam("@phone", Phone ?? string.Empty));
+            parms.Add(new SmartParam("@alternate_phone", AlternatePhone ?? string.Empty));
+            return parms.ToArray();
+        }
+    }
 }
 
 namespace GalraNo.GaldaRel.Data

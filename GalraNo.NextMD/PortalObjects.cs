@@ -418,11 +418,15 @@ namespace GalraNo.GaldaRel.Appointments
             AppointmentId = PersonId = Description = string.Empty;
         }
 
-        /// <summary>True where the appointment is already in the practice's appointments (nx_appointment).</summary>
+        /// <summary>
+        /// True where the appointment is already in the practice's appointments (nx_appointment) as its save
+        /// would leave it: of the same status, cancelled and deleted alike.
+        /// </summary>
         public static bool HasAppointmentBeenSent(ClientDatabaseConnection cdb, EPMAppointment appointment)
         {
-            return cdb.ExecuteScalar("SELECT COUNT(*) FROM nx_appointment WHERE row_id = @row_id",
-                new SmartParam("@row_id", appointment.AppointmentId)) > 0;
+            return cdb.ExecuteScalar("SELECT COUNT(*) FROM nx_appointment WHERE row_id = @row_id AND status = @status AND cancel_ind = @cancel_ind AND delete_ind = @delete_ind",
+                new SmartParam("@row_id", appointment.AppointmentId), new SmartParam("@status", appointment.Status ?? string.Empty),
+                new SmartParam("@cancel_ind", appointment.Canceled ? "Y" : "N"), new SmartParam("@delete_ind", appointment.IsDeleted ? "Y" : "N")) > 0;
         }
 
         public string AppointmentId { get; set; }

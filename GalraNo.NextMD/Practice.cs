@@ -204,6 +204,64 @@ namespace GalraNo.GaldaRel.Practice
                     return base.SetValue(index, ref reader);
             }
         }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM practice WHERE practice_id = @practice_id";
+        }
+
+        protected override SmartParam[] SQLExistsValues(ClientDatabaseConnection cdb)
+        {
+            return new SmartParam[] { new SmartParam("@practice_id", PracticeId ?? string.Empty) };
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO practice (enterprise_id, practice_id, practice_name, nx_enterprise_id, nx_system_id, home_link_url, from_email, email_alias, delete_ind) " +
+                "VALUES (@enterprise_id, @practice_id, @Name, @nx_enterprise_id, @nx_system_id, @home_link_url, @from_email, @email_alias, @delete_ind)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE practice SET practice_name = @Name, nx_enterprise_id = @nx_enterprise_id, nx_system_id = @nx_system_id, home_link_url = @home_link_url, " +
+                "from_email = @from_email, email_alias = @email_alias, delete_ind = @delete_ind WHERE practice_id = @practice_id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@enterprise_id", EnterpriseId ?? string.Empty));
+            parms.Add(new SmartParam("@practice_id", PracticeId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_enterprise_id", NxEnterpriseId ?? string.Empty));
+            parms.Add(new SmartParam("@nx_system_id", NxSystemId ?? string.Empty));
+            parms.Add(new SmartParam("@home_link_url", HomeLinkUrl ?? string.Empty));
+            parms.Add(new SmartParam("@from_email", FromEmail ?? string.Empty));
+            parms.Add(new SmartParam("@email_alias", EmailAlias ?? string.Empty));
+            return parms.ToArray();
+        }
+
+        /// <summary>Saves the practice (table practice) and then its link to its portal id (table brilelix_practices, practice_id to nx_practice_id).</summary>
+        public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            if (!base.Save(cdb, currentUser))
+                return false;
+            try
+            {
+                SmartParam[] parms = { new SmartParam("@practice_id", PracticeId ?? string.Empty), new SmartParam("@nx_practice_id", Id) };
+                if (cdb.ExecuteScalar("SELECT COUNT(*) FROM brilelix_practices WHERE practice_id = @practice_id", parms[0]) == 0)
+                    cdb.ExecuteNonQuery("INSERT INTO brilelix_practices (practice_id, nx_practice_id) VALUES (@practice_id, @nx_practice_id)", parms);
+                else
+                    cdb.ExecuteNonQuery("UPDATE brilelix_practices SET nx_practice_id = @nx_practice_id WHERE practice_id = @practice_id", parms);
+                return true;
+            }
+            catch (Exception ex)
+            {
+                LastErrorMessage = UtilityFunctions.RecursiveExceptionMessage(ex);
+                ExceptionHandler.ShowGUI = false;
+                ExceptionHandler.HandleException(ex);
+                return false;
+            }
+        }
     }
 
     /// <summary>The practices of a client database, or the one of an id.</summary>
@@ -379,6 +437,31 @@ namespace GalraNo.GaldaRel.Practice
                     return base.SetValue(index, ref reader);
             }
         }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM enterprise WHERE enterprise_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO enterprise (enterprise_id, enterprise_name, primary_notification_email, secondary_notification_email, delete_ind) " +
+                "VALUES (@Id, @Name, @primary_notification_email, @secondary_notification_email, @delete_ind)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE enterprise SET enterprise_name = @Name, primary_notification_email = @primary_notification_email, " +
+                "secondary_notification_email = @secondary_notification_email, delete_ind = @delete_ind WHERE enterprise_id = @Id";
+        }
+
+        protected override SmartParam[] SQLCommonInsertUpdateValues(ClientDatabaseConnection cdb, NGWebObject currentUser)
+        {
+            List<SmartParam> parms = new List<SmartParam>(base.SQLCommonInsertUpdateValues(cdb, currentUser));
+            parms.Add(new SmartParam("@primary_notification_email", PrimaryNotificationEmail ?? string.Empty));
+            parms.Add(new SmartParam("@secondary_notification_email", SecondaryNotificationEmail ?? string.Empty));
+            return parms.ToArray();
+        }
     }
 
     /// <summary>The enterprises of a client database of an id.</summary>
@@ -500,7 +583,7 @@ namespace GalraNo.GaldaRel.Practice
         public string ClientVersion { get; set; }
     }
 
-    /// <summary>The system a heartbeat reports on.</summary>
+    /// <summary>The system a heartbeat reports on (table portal_system, its id system_id).</summary>
     [Serializable]
     public partial class GaldaRelSystem : NGWebObject
     {
@@ -517,5 +600,21 @@ namespace GalraNo.GaldaRel.Practice
 
         /// <summary>The id the site gives its system.</summary>
         public string SystemId { get; set; }
+
+        protected override string SQLExistsStatement(ClientDatabaseConnection cdb)
+        {
+            return "SELECT COUNT(*) FROM portal_system WHERE system_id = @Id";
+        }
+
+        protected override string SQLInsertStatement(ClientDatabaseConnection cdb)
+        {
+            return "INSERT INTO portal_system (system_id, name, delete_ind, created_by, create_timestamp, modified_by, modify_timestamp) " +
+                "VALUES (@Id, @Name, @delete_ind, @created_by, @create_timestamp, @modified_by, @modify_timestamp)";
+        }
+
+        protected override string SQLUpdateStatement(ClientDatabaseConnection cdb)
+        {
+            return "UPDATE portal_system SET name = @Name, delete_ind = @delete_ind, modified_by = @modified_by, modify_timestamp = @modify_timestamp WHERE system_id = @Id";
+        }
     }
 }
