@@ -240,11 +240,14 @@ namespace GalraNo.GaldaRel.Practice
             return parms.ToArray();
         }
 
-        /// <summary>Saves the practice (table practice) and then its link to its portal id (table brilelix_practices, practice_id to nx_practice_id).</summary>
+        /// <summary>Saves the practice (table practice) and then its link to its portal id (table brilelix_practices, practice_id to nx_practice_id),
+        /// where it carries one (a practice read from the table holds its practice id as its id).</summary>
         public override bool Save(ClientDatabaseConnection cdb, NGWebObject currentUser)
         {
             if (!base.Save(cdb, currentUser))
                 return false;
+            if (Id == PracticeId)
+                return true;
             try
             {
                 SmartParam[] parms = { new SmartParam("@practice_id", PracticeId ?? string.Empty), new SmartParam("@nx_practice_id", Id) };
@@ -474,7 +477,7 @@ namespace GalraNo.GaldaRel.Practice
         /// <summary>Every enterprise of the client database.</summary>
         public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb)
         {
-            using (DBCommand cmd = cdb.CreateDBCommand("SELECT enterprise_id, enterprise_name FROM enterprise ORDER BY enterprise_id"))
+            using (DBCommand cmd = cdb.CreateDBCommand("SELECT enterprise_id, enterprise_name, primary_notification_email, secondary_notification_email FROM enterprise ORDER BY enterprise_id"))
             {
                 LoadFromDatabase(cdb, cmd);
             }
