@@ -23,8 +23,8 @@ Friend Enum MITAREXReportStatments
     rptstmtsi1 = 36
     rptstmtsi2 = 37
     rptstmtsi3 = 38
-    rptstmtli = 40 ' fills the transactions table step 41 sums
-    rptstmtli1 = 41
+    rptstmtli = 41
+    rptstmtli1 = 74 ' adds the charge to what step 41 sums
     rptstmtts = 46
     rptstmtap1 = 53
     rptstmtap2 = 54

@@ -96,7 +96,7 @@ Partial Module modCollectionRcv
             "charge_age integer null, location_id uniqueidentifier null, location_name varchar(40) null, source_id uniqueidentifier null, source_type char(1) null, source_nbr numeric null, " &
             "detail_type char(1) null, rendering_id uniqueidentifier null, prov_last_name varchar(25) null, prov_first_name varchar(25) null, prov_middle_name varchar(25) null, financial_class uniqueidentifier null, " &
             "financial_class_desc varchar(100) null, payer_id uniqueidentifier null, payer_name varchar(40) null, ins_amt money null, pat_amt money null, unnapplied_amt money null, " &
-            "status char(1) null, place_of_service varchar(2) null, place_of_service_desc varchar(100) null, begin_date_of_service datetime null, patient_type_id uniqueidentifier null, " &
+            "status char(1) null, place_of_service varchar(2) null, place_of_service_desc varchar(100) null, begin_date_of_service char(8) null, patient_type_id uniqueidentifier null, " &
             "patient_type_desc varchar(100) null, service_item_lib_id uniqueidentifier null, service_item_id varchar(20) null, service_item_description varchar(255) null, person_id uniqueidentifier null, " &
             "person_nbr char(12) null, last_name varchar(60) null, first_name varchar(60) null, middle_name varchar(25) null, date_of_birth char(8) null, patient_age char(8) null, " &
             "address_line_1 varchar(55) null, address_line_2 varchar(55) null, city varchar(35) null, state char(3) null, zip char(9) null, country_id uniqueidentifier null, " &
@@ -106,7 +106,7 @@ Partial Module modCollectionRcv
             "refer_provider_name varchar(78) null, admit_provider_id uniqueidentifier null, admit_provider_name varchar(78) null, consult1_provider_id uniqueidentifier null, " &
             "consult1_provider_name varchar(78) null, consult2_provider_id uniqueidentifier null, consult2_provider_name varchar(78) null, supervisor_provider_id uniqueidentifier null, " &
             "supervisor_provider_name varchar(78) null, enc_rendering_id uniqueidentifier null, midlevel_id uniqueidentifier null, midlevel_name varchar(78) null, " &
-            "facility_location_id uniqueidentifier null, facility_name varchar(40) null, fqhc_enc_ind char(1) null, outsource_ind char(1) null, outsource_date datetime null, " &
+            "facility_location_id uniqueidentifier null, facility_name varchar(40) null, fqhc_enc_ind char(1) null, outsource_ind char(1) null, outsource_date char(8) null, " &
             "outsource_agency_id uniqueidentifier null, outsource_agency_desc varchar(40) null, uds_homeless_status_id uniqueidentifier null, uds_migrant_worker_status_id uniqueidentifier null, " &
             "uds_language_barrier_id uniqueidentifier null, uds_primary_med_coverage_id uniqueidentifier null, ethnicity_id uniqueidentifier null, uds_tribal_affiliation_id uniqueidentifier null, " &
             "uds_blood_quantum_id uniqueidentifier null, uds_school_hlth_ctr_id uniqueidentifier null, uds_pub_hsng_pri_care_id uniqueidentifier null, uds_veteran_status char(1) null, " &

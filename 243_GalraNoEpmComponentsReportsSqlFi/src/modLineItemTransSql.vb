@@ -155,8 +155,8 @@ Friend Module modLineItemTransSql
             " (practice_id char(4) not null, practice_name varchar(40) null, section_name varchar(40) null, trans_id uniqueidentifier null, charge_id uniqueidentifier null, " &
             "source_id uniqueidentifier null, source_type char(1) null, source_type_desc varchar(30) null, source_nbr numeric null, enc_nbr numeric null, enc_status char(1) null, " &
             "location_id uniqueidentifier null, location_name varchar(40) null, location_subgrouping1_id uniqueidentifier null, location_subgrouping2_id uniqueidentifier null, " &
-            "location_subgrouping1_desc varchar(100) null, location_subgrouping2_desc varchar(100) null, post_date datetime null, post_ind char(1) null, closing_date datetime null, " &
-            "override_closing_date datetime null, batch_date datetime null, batch_nbr char(4) null, batch_description varchar(80) null, ent_batch_nbr char(4) null, ent_batch_date datetime null, " &
+            "location_subgrouping1_desc varchar(100) null, location_subgrouping2_desc varchar(100) null, post_date char(8) null, post_ind char(1) null, closing_date char(8) null, " &
+            "override_closing_date char(8) null, batch_date char(8) null, batch_nbr char(4) null, batch_description varchar(80) null, ent_batch_nbr char(4) null, ent_batch_date char(8) null, " &
             "trans_batch_category_id uniqueidentifier null, trans_batch_category varchar(100) null, tracking_desc_40 varchar(80) null, transaction_notes varchar(8000) null, " &
             "person_id uniqueidentifier null, guar_id uniqueidentifier null, name varchar(150) null, person_nbr char(12) null, address_line_1 varchar(55) null, address_line_2 varchar(55) null, city varchar(35) null, " &
             "state char(3) null, zip char(9) null, country_id uniqueidentifier null, county_id uniqueidentifier null, county_desc varchar(100) null, sex char(1) null, sex_desc varchar(30) null, " &
@@ -166,7 +166,7 @@ Friend Module modLineItemTransSql
             "case_id uniqueidentifier null, case_num varchar(20) null, case_desc varchar(100) null, case_sts varchar(30) null, case_emp_id uniqueidentifier null, case_emp_name varchar(60) null, " &
             "charge_amt money null, approved_amt money null, allowed_amt money null, tran_date datetime null, tran_code_id uniqueidentifier null, source char(1) null, " &
             "cc_vendor_nbr varchar(50) null, cc_vendor_processor_name varchar(50) null, merchant_id varchar(50) null, " & sAmtCol & " money null, trans_status char(1) null, " &
-            "trans_status_desc varchar(30) null, reason_codes varchar(255) null, deductible_amt money null, begin_date_of_service datetime null, cpt4_code_id varchar(20) null, " &
+            "trans_status_desc varchar(30) null, reason_codes varchar(255) null, deductible_amt money null, begin_date_of_service char(8) null, cpt4_code_id varchar(20) null, " &
             "cpt4_description varchar(255) null, service_item_lib_id uniqueidentifier null, library_desc_50 varchar(50) null, service_item_id varchar(20) null, " &
             "service_item_description varchar(255) null, cob1_amt money null, cob2_amt money null, cob3_amt money null, pat_amt money null, baddebt_amt money null, " &
             "self_less_baddebt_amt money null, unit_price money null, quantity numeric(19,2) null, poverty_pct numeric null, poverty_cat varchar(20) null, " &
@@ -193,7 +193,7 @@ Friend Module modLineItemTransSql
             "supervisor_provider_id uniqueidentifier null, supervisor_provider_name varchar(78) null, facility_location_id uniqueidentifier null, facility_name varchar(40) null, " &
             "invoice_desc_1 varchar(80) null, invoice_desc_2 varchar(80) null, final_bill_date char(8) null, last_bill_date char(8) null, fqhc_enc_ind char(1) null, " &
             "ch_notes varchar(255) null, revenue_description varchar(80) null, value_code varchar(20) null, occur_code varchar(20) null, outsource_ind char(1) null, " &
-            "outsource_date datetime null, outsource_agency_id uniqueidentifier null, outsource_agency_desc varchar(40) null, agency_id uniqueidentifier null, agency_description varchar(40) null, " &
+            "outsource_date char(8) null, outsource_agency_id uniqueidentifier null, outsource_agency_desc varchar(40) null, agency_id uniqueidentifier null, agency_description varchar(40) null, " &
             "ud_demo1_id uniqueidentifier null, ud_demo1 varchar(100) null, ud_demo2_id uniqueidentifier null, ud_demo2 varchar(100) null, ud_demo3_id uniqueidentifier null, ud_demo3 varchar(100) null, " &
             "ud_demo4_id uniqueidentifier null, ud_demo4 varchar(100) null, ud_demo5_id uniqueidentifier null, ud_demo5 varchar(100) null, ud_demo6_id uniqueidentifier null, ud_demo6 varchar(100) null, " &
             "ud_demo7_id uniqueidentifier null, ud_demo7 varchar(100) null, ud_demo8_id uniqueidentifier null, ud_demo8 varchar(100) null, ud_demo9_id uniqueidentifier null, ud_demo9 varchar(100) null, " &
