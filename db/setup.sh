@@ -99,8 +99,9 @@ PWD=$DBPASS
 [ENVIRONMENT]
 LocalDirectory=$WINDOWS_DIR\\
 INI
-# 110's significant-event log names the file in lower case.
+# 110's significant-event log names the file in lower case, 009's EPM alerts as NGConfig.ini.
 ln -sf NGConfig.INI "$WINDOWS_DIR/ngconfig.ini"
+ln -sf NGConfig.INI "$WINDOWS_DIR/NGConfig.ini"
 
 # The EPM's temp folder: 170 upper-cases its image cache path whole (as Windows paths have no case), so the
 # temp folder that the EPM start names (TMPDIR) is one whose name is upper case.

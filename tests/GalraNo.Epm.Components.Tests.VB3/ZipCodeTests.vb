@@ -8,17 +8,18 @@ Public Class ZipCodeTests
 
     Private ReadOnly m_Session As New EpmSession(93503, "9353", "93503")
     Private ReadOnly m_County As String = Guid.NewGuid().ToString()
-    Private ReadOnly m_Country As String = Guid.NewGuid().ToString()
+    ' The country list's USA (db/590).
+    Private ReadOnly m_Country As String = m_Session.Value("SELECT mstr_list_item_id FROM mstr_lists WHERE mstr_list_type = 'country' AND mstr_list_item_desc = 'USA'").GetString()
 
     Public Sub New()
         Clean()
-        m_Session.Exec("INSERT INTO mstr_lists (mstr_list_type, mstr_list_item_id, mstr_list_item_desc) VALUES ('county', @p0::uuid, 'Lake T35'), ('country', @p1::uuid, 'USA')", m_County, m_Country)
+        m_Session.Exec("INSERT INTO mstr_lists (mstr_list_type, mstr_list_item_id, mstr_list_item_desc) VALUES ('county', @p0::uuid, 'Lake T35')", m_County)
         m_Session.Exec("INSERT INTO zip_mstr (zip, city, state, county_id, country_id, area_code, delete_ind) VALUES ('93535', 'Lakeview', 'CA', @p0::uuid, @p1::uuid, '661', 'N')", m_County, m_Country)
     End Sub
 
     Private Sub Clean()
         m_Session.Exec("DELETE FROM zip_mstr WHERE zip = '93535'")
-        m_Session.Exec("DELETE FROM mstr_lists WHERE mstr_list_item_desc = 'Lake T35' OR (mstr_list_type = 'country' AND mstr_list_item_id = @p0::uuid)", m_Country)
+        m_Session.Exec("DELETE FROM mstr_lists WHERE mstr_list_item_desc = 'Lake T35'")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -10,7 +10,8 @@ Public Class ZipCodeIssue45Tests
     Private Const Zip As String = "91545"
     ' Fixed ids: the database object keeps the master lists it read for the whole process.
     Private Const m_County As String = "91520000-0000-0000-0000-000000000001"
-    Private Const m_Country As String = "91520000-0000-0000-0000-000000000002"
+    ' The country list's USA (db/590).
+    Private ReadOnly m_Country As String
     Private ReadOnly m_Session As EpmSession
 
     Public Sub New()
@@ -21,6 +22,7 @@ Public Class ZipCodeIssue45Tests
             GetType(GalraNo.Epm.Components.Odbc.NGEPMCDBADO).GetField(sTimer, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, 0)
         Next
         m_Session = New EpmSession("9152")
+        m_Country = m_Session.Value("SELECT mstr_list_item_id FROM mstr_lists WHERE mstr_list_type = 'country' AND mstr_list_item_desc = 'USA'")
         ' The practice's country (its preference, which the EPM's start hands misc).
         m_Session.Misc.CountryKey = m_Country.ToUpper()
     End Sub
@@ -29,11 +31,10 @@ Public Class ZipCodeIssue45Tests
         Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("ZipCodeIssue45Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
             db.ExecuteNonQuery("DELETE FROM zip_mstr WHERE zip = '" & Zip & "' OR city = 'Newtown T152'")
             db.ExecuteNonQuery("DELETE FROM code_tables WHERE description = 'State T152'")
-            db.ExecuteNonQuery("DELETE FROM mstr_lists WHERE mstr_list_item_id IN (@p0::uuid, @p1::uuid)", New GalraNo.Data.SmartParam("@p0", m_County), New GalraNo.Data.SmartParam("@p1", m_Country))
+            db.ExecuteNonQuery("DELETE FROM mstr_lists WHERE mstr_list_item_id = @p0::uuid", New GalraNo.Data.SmartParam("@p0", m_County))
             If bRemoveOnly Then Return
             db.ExecuteNonQuery("INSERT INTO code_tables (code_type, code, description, delete_ind) VALUES ('state', 'T5', 'State T152', 'N')")
-            db.ExecuteNonQuery("INSERT INTO mstr_lists (mstr_list_type, mstr_list_item_id, mstr_list_item_desc, delete_ind, cache_ind, enterprise_id) VALUES ('county', @p0::uuid, 'County T152', 'N', 'Y', '00000'), ('country', @p1::uuid, 'USA', 'N', 'Y', '00000')",
-                               New GalraNo.Data.SmartParam("@p0", m_County), New GalraNo.Data.SmartParam("@p1", m_Country))
+            db.ExecuteNonQuery("INSERT INTO mstr_lists (mstr_list_type, mstr_list_item_id, mstr_list_item_desc, delete_ind, cache_ind, enterprise_id) VALUES ('county', @p0::uuid, 'County T152', 'N', 'Y', '00000')", New GalraNo.Data.SmartParam("@p0", m_County))
         End Using
     End Sub
 

@@ -10,7 +10,8 @@ Public Class ZipCodeIssue53Tests
     Private Shared ReadOnly Zips As String() = {"95301", "95302"}
     ' Fixed ids: the database object keeps the master lists it read for the whole process.
     Private Const m_County As String = "95310000-0000-0000-0000-000000000001"
-    Private Const m_Country As String = "95310000-0000-0000-0000-000000000002"
+    ' The country list's USA (db/590).
+    Private ReadOnly m_Country As String
     Private ReadOnly m_Session As EpmSession
 
     Public Sub New()
@@ -21,16 +22,16 @@ Public Class ZipCodeIssue53Tests
             GetType(GalraNo.Epm.Components.Odbc.NGEPMCDBADO).GetField(sTimer, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, 0)
         Next
         m_Session = New EpmSession("9153")
+        m_Country = m_Session.Value("SELECT mstr_list_item_id FROM mstr_lists WHERE mstr_list_type = 'country' AND mstr_list_item_desc = 'USA'")
         m_Session.Misc.CountryKey = m_Country.ToUpper()
     End Sub
 
     Private Sub Clean(Optional ByVal bRemoveOnly As Boolean = True)
         Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("ZipCodeIssue53Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
             db.ExecuteNonQuery("DELETE FROM zip_mstr WHERE zip IN ('" & Zips(0) & "', '" & Zips(1) & "')")
-            db.ExecuteNonQuery("DELETE FROM mstr_lists WHERE mstr_list_item_id IN (@p0::uuid, @p1::uuid)", New GalraNo.Data.SmartParam("@p0", m_County), New GalraNo.Data.SmartParam("@p1", m_Country))
+            db.ExecuteNonQuery("DELETE FROM mstr_lists WHERE mstr_list_item_id = @p0::uuid", New GalraNo.Data.SmartParam("@p0", m_County))
             If bRemoveOnly Then Return
-            db.ExecuteNonQuery("INSERT INTO mstr_lists (mstr_list_type, mstr_list_item_id, mstr_list_item_desc, delete_ind, cache_ind, enterprise_id) VALUES ('county', @p0::uuid, 'County T153', 'N', 'Y', '00000'), ('country', @p1::uuid, 'USA T153', 'N', 'Y', '00000')",
-                               New GalraNo.Data.SmartParam("@p0", m_County), New GalraNo.Data.SmartParam("@p1", m_Country))
+            db.ExecuteNonQuery("INSERT INTO mstr_lists (mstr_list_type, mstr_list_item_id, mstr_list_item_desc, delete_ind, cache_ind, enterprise_id) VALUES ('county', @p0::uuid, 'County T153', 'N', 'Y', '00000')", New GalraNo.Data.SmartParam("@p0", m_County))
         End Using
     End Sub
 
@@ -73,7 +74,7 @@ Public Class ZipCodeIssue53Tests
                     form.Controls.Find("txtCity", True)(0).Text = "Newtown T153"
                     cboState.CtlText = states(iZip)
                     CType(form.Controls.Find("cboCounty", True)(0), MITAREXComboEx).CtlText = "County T153"
-                    CType(form.Controls.Find("cboCountry", True)(0), MITAREXComboEx).CtlText = "USA T153"
+                    CType(form.Controls.Find("cboCountry", True)(0), MITAREXComboEx).CtlText = "USA"
                     CType(form.Controls.Find("cmdOK", True)(0), Button).PerformClick()
                     If form.Visible Then form.Close()
                 End Sub)
