@@ -1,6 +1,6 @@
 -- Payer master and code tables read by 007 GalraNo.DataAccess (PayerDAL, CodeTablesDbHelper).
 CREATE TABLE IF NOT EXISTS payer_mstr (
-    payer_id             varchar(36) PRIMARY KEY,
+    payer_id             uuid PRIMARY KEY,
     payer_name           varchar(40),
     address_line_1       varchar(55),
     address_line_2       varchar(55),

@@ -35,7 +35,7 @@ CREATE TABLE IF NOT EXISTS task_mstr (
     task_id              varchar(36) NOT NULL,
     enterprise_id        varchar(5),
     practice_id          varchar(4),
-    task_type_id         varchar(36),
+    task_type_id         uuid,
     task_type_action_member_id varchar(36),
     task_action_id       integer,
     source1_id           varchar(36),

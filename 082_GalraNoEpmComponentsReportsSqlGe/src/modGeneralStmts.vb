@@ -105,6 +105,7 @@ Module modGeneralStmts
             .ColumnAlign = 2
             .FilterColumn = "pe.enc_nbr"
             .ColumnAlias = 91
+            .ColumnFormat = "############"
             .FilterType = 3
             .SortOrder = 1
         End With

@@ -87,6 +87,7 @@ namespace SqlServer
             UpdateFrom(t);
             Functions(t);
             Top(t);
+            InsertSelectNulls(t);
             NullColumns(t);
             CaseColumns(t);
             return Join(t);
@@ -399,6 +400,41 @@ namespace SqlServer
         #endregion
 
         #region Rewrites
+
+        /// <summary>
+        /// A bare NULL in the select list of "INSERT INTO t (c, ...) SELECT ..." takes its target column's type on SQL
+        /// Server; PostgreSQL gives it text where the query settles its own types (SELECT DISTINCT), which an int or
+        /// uuid column refuses. It is made a null of the target column's type: a scalar query of that column that
+        /// returns no row.
+        /// </summary>
+        private static void InsertSelectNulls(List<Tok> t)
+        {
+            int v = Next(t, 0), into = v < 0 || !t[v].Is("INSERT") ? -1 : Next(t, v + 1);
+            int tbl = into < 0 || !t[into].Is("INTO") ? -1 : Next(t, into + 1);
+            int open = tbl < 0 ? -1 : Next(t, tbl + 1);
+            if (open < 0 || t[open].Kind != K.LParen)
+                return;
+            int close = Close(t, open), sel = Next(t, close + 1);
+            if (sel < 0 || !t[sel].Is("SELECT"))
+                return;
+            var columns = new List<string>();
+            foreach (int c in new[] { open }.Concat(Commas(t, open, close)))
+                columns.Add(t[Next(t, c + 1)].Text);
+            int item = Next(t, sel + 1), n = 0, depth = 0;
+            if (item >= 0 && (t[item].Is("DISTINCT") || t[item].Is("ALL")))
+                item = Next(t, item + 1);
+            for (int i = item; i >= 0 && i < t.Count; i++)
+            {
+                if (t[i].Kind == K.LParen) depth++;
+                else if (t[i].Kind == K.RParen) depth--;
+                if (depth != 0 || t[i].Kind == K.Space) continue;
+                if (t[i].Is("FROM") || t[i].Is("UNION") || t[i].Kind == K.Semi) break;
+                if (t[i].Kind == K.Comma) { n++; item = Next(t, i + 1); continue; }
+                int after = Next(t, i + 1);
+                if (i == item && t[i].Is("NULL") && n < columns.Count && (after < 0 || t[after].Kind == K.Comma || t[after].Is("FROM")))
+                    t[i] = new Tok(K.Word, "(SELECT " + columns[n] + " FROM " + t[tbl].Text + " WHERE false)");
+            }
+        }
 
         /// <summary>
         /// A bare NULL column of a query (SELECT NULL AS x) is an int on SQL Server, text on PostgreSQL: it is made an
