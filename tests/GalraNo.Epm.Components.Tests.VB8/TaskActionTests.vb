@@ -13,13 +13,13 @@ Public Class TaskActionTests
         s.Exec("DELETE FROM task_mstr WHERE practice_id = @p0", PracticeId)
         s.Exec("DELETE FROM task_type_action WHERE task_type_action_id = 'T442-A'")
         s.Exec("DELETE FROM task_type_action_members WHERE practice_id = @p0", PracticeId)
-        s.Exec("DELETE FROM task_type_mstr WHERE task_type_id = 'T442-TYPE'")
+        s.Exec("DELETE FROM task_type_mstr WHERE task_type_id = '74420000-0000-0000-0000-000000000001'")
         s.Exec("DELETE FROM task_actions WHERE task_action_id = @p0 AND description = 'T442'", BadAddressAction)
         If remove Then Return
         s.Exec("INSERT INTO task_actions (task_action_id, description) VALUES (@p0, 'T442')", BadAddressAction)
         s.Exec("INSERT INTO task_type_action (task_type_action_id, task_action_id, action_type, source_type) VALUES ('T442-A', @p0, '1', 'BB')", BadAddressAction)
-        s.Exec("INSERT INTO task_type_action_members (task_type_action_member_id, task_type_action_id, practice_id, task_type_id) VALUES ('T442-M', 'T442-A', @p0, 'T442-TYPE')", PracticeId)
-        s.Exec("INSERT INTO task_type_mstr (task_type_id, description, delete_ind) VALUES ('T442-TYPE', 'Check the address', 'N')")
+        s.Exec("INSERT INTO task_type_action_members (task_type_action_member_id, task_type_action_id, practice_id, task_type_id) VALUES ('T442-M', 'T442-A', @p0, '74420000-0000-0000-0000-000000000001')", PracticeId)
+        s.Exec("INSERT INTO task_type_mstr (task_type_id, description, delete_ind) VALUES ('74420000-0000-0000-0000-000000000001', 'Check the address', 'N')")
     End Sub
 
     ' A person's bad address data raises the practice's task for it: the task of the rule's type is added for the

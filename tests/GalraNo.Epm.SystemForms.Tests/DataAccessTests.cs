@@ -34,7 +34,7 @@ namespace GalraNo.Epm.SystemForms.Tests
 
         private static void Clean()
         {
-            Database.Run("DELETE FROM payer_mstr WHERE payer_id LIKE 'a7000000-%'");
+            Database.Run("DELETE FROM payer_mstr WHERE payer_id IN ('" + PayerA + "', '" + PayerB + "', '" + PayerGone + "')");
             Database.Run("DELETE FROM preference_list WHERE user_id = @u", new SmartParam("@u", PrefUser));
             Database.Run("DELETE FROM code_tables WHERE code_type LIKE 'h007_%'");
         }

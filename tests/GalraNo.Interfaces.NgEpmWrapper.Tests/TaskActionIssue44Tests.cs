@@ -43,13 +43,13 @@ namespace GalraNo.Interfaces.NgEpmWrapper.Tests
             Exec("DELETE FROM task_mstr WHERE practice_id = @p0", PracticeId);
             Exec("DELETE FROM task_type_action WHERE task_type_action_id = 'T444-A'");
             Exec("DELETE FROM task_type_action_members WHERE practice_id = @p0", PracticeId);
-            Exec("DELETE FROM task_type_mstr WHERE task_type_id = 'T444-TYPE'");
+            Exec("DELETE FROM task_type_mstr WHERE task_type_id = '74440000-0000-0000-0000-000000000001'");
             Exec("DELETE FROM task_actions WHERE task_action_id = @p0 AND description = 'T444'", AgentTypeAction);
             if (remove) return;
             Exec("INSERT INTO task_actions (task_action_id, description) VALUES (@p0, 'T444')", AgentTypeAction);
             Exec("INSERT INTO task_type_action (task_type_action_id, task_action_id, action_type, source_type) VALUES ('T444-A', @p0, '1', 'BB')", AgentTypeAction);
-            Exec("INSERT INTO task_type_action_members (task_type_action_member_id, task_type_action_id, practice_id, task_type_id) VALUES ('T444-M', 'T444-A', @p0, 'T444-TYPE')", PracticeId);
-            Exec("INSERT INTO task_type_mstr (task_type_id, description, delete_ind) VALUES ('T444-TYPE', 'Review the lab import', 'N')");
+            Exec("INSERT INTO task_type_action_members (task_type_action_member_id, task_type_action_id, practice_id, task_type_id) VALUES ('T444-M', 'T444-A', @p0, '74440000-0000-0000-0000-000000000001')", PracticeId);
+            Exec("INSERT INTO task_type_mstr (task_type_id, description, delete_ind) VALUES ('74440000-0000-0000-0000-000000000001', 'Review the lab import', 'N')");
         }
 
         // The practice's rule for the interface event raises its task for the person, with the interface's details.
