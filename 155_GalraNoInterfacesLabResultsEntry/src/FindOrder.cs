@@ -591,10 +591,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
             // 
             resources.ApplyResources(this.cbOrderStatus, "cbOrderStatus");
             this.cbOrderStatus.Items.AddRange(new object[] {
-            resources.GetString("cbOrderStatus.Items"),
-            resources.GetString("cbOrderStatus.Items1"),
-            resources.GetString("cbOrderStatus.Items2"),
-            resources.GetString("cbOrderStatus.Items3")});
+            resources.GetString("cbOrderStatus.Items")});
             this.cbOrderStatus.Name = "cbOrderStatus";
             this.cbOrderStatus.KeyDown += new System.Windows.Forms.KeyEventHandler(this.fltrCtrls_KeyDown);
             // 
@@ -608,7 +605,10 @@ namespace GalraNo.Interfaces.LabResultsEntry
             resources.GetString("cbTestStatus.Items3"),
             resources.GetString("cbTestStatus.Items4"),
             resources.GetString("cbTestStatus.Items5"),
-            resources.GetString("cbTestStatus.Items6")});
+            resources.GetString("cbTestStatus.Items6"),
+            resources.GetString("cbTestStatus.Items7"),
+            resources.GetString("cbTestStatus.Items8"),
+            resources.GetString("cbTestStatus.Items9")});
             this.cbTestStatus.Name = "cbTestStatus";
             this.cbTestStatus.KeyDown += new System.Windows.Forms.KeyEventHandler(this.fltrCtrls_KeyDown);
             // 

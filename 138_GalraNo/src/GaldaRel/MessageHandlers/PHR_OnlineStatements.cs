@@ -26,6 +26,9 @@ namespace GalraNo.GaldaRel.MessageHandlers
     [MessageProcessorClassCategory(MessageProcessorProductCategory.GaldaRelPlus)]
     public sealed partial class OnlineStatements : MessageProcessorBase<GaldaRelStatement>
     {
+        public OnlineStatements(ref iQueueProcessorConfig cfg, ref iGaldaRelMessage msg, bool isPartOfBulkMessage)
+            : base(ref cfg, ref msg, isPartOfBulkMessage, "Online Statements") { }
+
         /// <summary>
         /// Runs on the client side after the base processing. The audit entry is best effort: any
         /// failure, including an empty practice lookup, is swallowed and the base result is

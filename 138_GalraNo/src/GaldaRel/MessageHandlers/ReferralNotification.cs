@@ -15,6 +15,9 @@ namespace GalraNo.GaldaRel.MessageHandlers
 	[MessageProcessorClass("REF-EMAIL", "A008110D-5C45-4753-A286-0C88DAD7526A" , "Referral Notification","Send a Community Health Portal Referral Email", true)]
 	public sealed partial class ReferralNotification : MessageProcessorBase<GaldaRelPatient>
 	{
+		public ReferralNotification(ref iQueueProcessorConfig cfg, ref iGaldaRelMessage msg, bool isPartOfBulkMessage)
+			: base(ref cfg, ref msg, isPartOfBulkMessage, "Referral Notification") { }
+
 		/// <summary>
 		/// Sends the referral-sent or referral-received template, depending on the flag set during
 		/// attachment parsing. The patient is looked up from MessageParam7 and the practice from

@@ -31,6 +31,9 @@ namespace GalraNo.NextMD.MessageHandlers
 	[MessageProcessorClassCategoryAttribute(MessageProcessorProductCategory.GalraNoServices)]
 	public sealed partial class EligibityCheckV2 : MessageProcessorBase<NGWebObject>
 	{
+		public EligibityCheckV2(ref iQueueProcessorConfig cfg, ref iNextMDMessage msg, bool isPartOfBulkMessage)
+			: base(ref cfg, ref msg, isPartOfBulkMessage, "Mail-Order Eligibility Request") { }
+
 		#region "Public Methods"
 
         public override bool ProcessMessageServer()

@@ -37,6 +37,9 @@ namespace GalraNo.NextMD.MessageHandlers
 	[MessageProcessorClass("RXMEDHIST", "A008110D-5C45-4753-A286-0C88DAD7526A", "Mail-Order Medicaton History Request", "Eligibility Request", true)]
 	public partial class LanteToMedHistory:MessageProcessorBase<NGWebObject>
 	{
+		public LanteToMedHistory(ref iQueueProcessorConfig cfg, ref iNextMDMessage msg, bool isPartOfBulkMessage)
+			: base(ref cfg, ref msg, isPartOfBulkMessage, "Mail-Order Medication History Request") { }
+
 
         #region server message operations
 		protected override bool ServerProcessFileAttachment()

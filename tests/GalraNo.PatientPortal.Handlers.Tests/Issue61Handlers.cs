@@ -1,0 +1,89 @@
+using System;
+using GalraNo.Core;
+using GalraNo.Data;
+using GalraNo.GaldaRel.Contracts;
+using GalraNo.GaldaRel.Data;
+using GalraNo.GaldaRel.Messages;
+using GalraNo.GaldaRel.Practice;
+using GalraNo.NextMD.Messages;
+using Xunit;
+
+namespace GalraNo.PatientPortal.Handlers.Tests
+{
+    // Issue 61 item 1: a waiting message of each of these four types is handed to its 138 handler through the handler
+    // list the queue processors load (the handler is made with the (config, message, bool) constructor), as in
+    // PortalSavesIssue54aTests; a referral notice of each kind for a patient of the practice is then processed and taken
+    // off the queue.
+    public class Issue61Handlers : IDisposable
+    {
+        private const string Dsn = "Interface58UD2";
+        private const string User = "testuser";
+        private const string Password = "<password>";
+        private const string PortalGuid = "A008110D-5C45-4753-A286-0C88DAD7526A";
+        private const string Practice = "I61P";
+        private const string Person = "61610000-0000-4000-8000-0000000000C1";
+
+        public Issue61Handlers()
+        {
+            Dispose();
+            using (var db = Db())
+            {
+                db.ExecuteNonQuery("INSERT INTO practice (practice_id, practice_name, enterprise_id, delete_ind) VALUES (@id, 'I61 Practice', 'I61EN', 'N')",
+                    new SmartParam("@id", Practice));
+                db.ExecuteNonQuery("INSERT INTO profile (person_id, first_name, last_name, email_address, practice_id) VALUES (@id, 'Rena', 'Referred', 'rena.i61@patient.example', @p)",
+                    new SmartParam("@id", Person), new SmartParam("@p", Practice));
+            }
+        }
+
+        public void Dispose()
+        {
+            using (var db = Db())
+            {
+                db.ExecuteNonQuery("DELETE FROM portal_message WHERE nx_practice_id = @p", new SmartParam("@p", Practice));
+                db.ExecuteNonQuery("DELETE FROM profile WHERE person_id = @id", new SmartParam("@id", Person));
+                db.ExecuteNonQuery("DELETE FROM practice WHERE practice_id = @p", new SmartParam("@p", Practice));
+            }
+        }
+
+        private static DatabaseClient Db()
+        {
+            return new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Handlers.Tests"), Dsn, User, Password);
+        }
+
+        /// <summary>A message the site exported (the server's side), saved to wait and handed to the handler of its type.</summary>
+        private static iMessageProcessor Handler(string type, string xml)
+        {
+            OdbcDataSource dsn = new OdbcDataSource(Dsn, User, Password);
+            iQueueProcessorConfig cfg = new QueueProcessorConfigServer(dsn, "HANDLER TEST SERVER", "TEST");
+            iGaldaRelMessage msg;
+            using (var cdb = new GalraNo.NextMD.Data.ClientDatabaseConnection(dsn))
+            {
+                GaldaRelExportMessage sent = new GaldaRelExportMessage { Type = type, NXPracticeGUID = Practice, MessageParam7 = Person, Message = xml };
+                Assert.True(sent.Save(cdb, new ServiceUserAccount()));
+                msg = new GaldaRelExportMessageCollection(cdb, sent.Id)[0];
+            }
+            MessageHandlerDictionary handlers = new MessageHandlerDictionary();
+            Assert.True(handlers.LoadFromAssembly("GalraNo.GaldaRel.MessageHandlers.dll"));
+            return handlers[GalraNo.NextMD.UtilityFunctions.ReplaceGuidChars(PortalGuid).ToUpper() + type].CreateObject(ref cfg, ref msg, false);
+        }
+
+        [Fact]
+        public void EachTypeIsTakenByItsHandlerAndReferralNoticesAreProcessed()
+        {
+            Assert.IsType<GalraNo.NextMD.MessageHandlers.EligibityCheckV2>(Handler("RX270V2", "ISA"));
+            Assert.IsType<GalraNo.NextMD.MessageHandlers.LanteToMedHistory>(Handler("RXMEDHIST", "<Message/>"));
+            Assert.IsType<GalraNo.GaldaRel.MessageHandlers.OnlineStatements>(Handler("STATEMENTS", "<GaldaRelStatement/>"));
+
+            foreach (string notice in new[] { "<ReferralSentNotificationData><PatientId>" + Person + "</PatientId></ReferralSentNotificationData>",
+                "<Referral><ReferralReceivedNotificationData><PatientId>" + Person + "</PatientId></ReferralReceivedNotificationData></Referral>" })
+            {
+                iMessageProcessor referral = Handler("REF-EMAIL", notice);
+                Assert.IsType<GalraNo.GaldaRel.MessageHandlers.ReferralNotification>(referral);
+                Assert.True(referral.ProcessMessageServer());
+            }
+            using (var db = Db())
+                Assert.Equal(0, Convert.ToInt32(db.ExecuteScalar("SELECT COUNT(*) FROM portal_message WHERE message_type = 'REF-EMAIL' AND nx_practice_id = @p",
+                    new SmartParam("@p", Practice))));
+        }
+    }
+}
