@@ -4,14 +4,14 @@
 CREATE TABLE IF NOT EXISTS person_payer (
     person_payer_id  varchar(36) PRIMARY KEY,
     person_id        varchar(36),
-    payer_id         varchar(36),
+    payer_id         uuid,
     payer_name       varchar(40),
     cob              varchar(1)
 );
 CREATE TABLE IF NOT EXISTS encounter_payer (
     enc_id           varchar(36),
     person_payer_id  varchar(36),
-    payer_id         varchar(36),
+    payer_id         uuid,
     cob              integer
 );
 CREATE TABLE IF NOT EXISTS contract_mstr (

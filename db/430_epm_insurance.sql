@@ -262,7 +262,7 @@ CREATE TABLE IF NOT EXISTS person_employers (
 CREATE TABLE IF NOT EXISTS employer_payers (
     employer_payer_id  varchar(36) PRIMARY KEY,
     employer_id        varchar(36),
-    payer_id           varchar(36),
+    payer_id           uuid,
     delete_ind         char(1) DEFAULT 'N',
     row_timestamp      timestamp DEFAULT now()
 );

@@ -27,7 +27,7 @@ CREATE TABLE IF NOT EXISTS practice_contract_edits (
 );
 CREATE TABLE IF NOT EXISTS practice_location_payers (
     practice_id            varchar(4),
-    location_id            varchar(36),
+    location_id            uuid,
     payer_id               varchar(36),
     ub92_fl_51             varchar(30),
     default_hold_date_ind  char(1),

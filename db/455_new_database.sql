@@ -25,7 +25,7 @@ CREATE TABLE IF NOT EXISTS patient_case (
     case_desc            varchar(255),
     case_status          varchar(20),
     employer_id          varchar(36),
-    referring_prov_id    varchar(36),
+    referring_prov_id    uuid,
     auth_id              varchar(36),
     referral_id          varchar(36),
     patient_type         varchar(20),

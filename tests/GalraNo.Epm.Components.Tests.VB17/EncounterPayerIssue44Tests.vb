@@ -44,7 +44,7 @@ Public Class EncounterPayerIssue44Tests
                     End Sub, Function(text) "OK")
                 Assert.DoesNotContain(messages, Function(m) m.Contains("ProrateEncounter Routine") OrElse m.Contains("invalid COB"))
                 Assert.Equal("3011", oPayer.Status)
-                Assert.Equal(payer & " 1", s.Value("SELECT payer_id || ' ' || cob FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounter, personPayer))
+                Assert.Equal(LCase(payer) & " 1", s.Value("SELECT payer_id || ' ' || cob FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounter, personPayer))
             Finally
                 s.Exec("DELETE FROM charges WHERE charge_id = @p0", charge)
                 s.Exec("DELETE FROM encounter_payer WHERE enc_id = @p0", encounter)

@@ -65,7 +65,7 @@ Public Class EncounterPayerIssue44bTests
                     End Sub, Function(text) "OK")
                 Assert.Equal("3011", oPayer.Status)
                 Dim saved = s.Value("SELECT payer_id || ' ' || cob FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounter, personPayer)
-                Return If(saved Is Nothing, Nothing, saved.Replace(payer, ""))
+                Return If(saved Is Nothing, Nothing, saved.Replace(LCase(payer), ""))
             Finally
                 s.Exec("DELETE FROM encounter_payer WHERE enc_id = @p0", encounter)
                 s.Exec("DELETE FROM patient_encounter WHERE enc_id = @p0", encounter)

@@ -54,7 +54,7 @@ Public Class EncounterPayerIssue53Tests
                 Assert.Equal("3011", oPayer.Status)
                 Assert.Equal(2, offered.Count)
                 For i As Integer = 0 To 2
-                    Assert.Equal(payer & " 1", s.Value("SELECT payer_id || ' ' || cob FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounters(i), personPayer))
+                    Assert.Equal(LCase(payer) & " 1", s.Value("SELECT payer_id || ' ' || cob FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounters(i), personPayer))
                     Assert.Equal("Encounter Insurance Re-Ordered - " & (9553 + i), s.Value("SELECT sig_msg FROM sig_events WHERE source2_id = @p0", encounters(i)))
                 Next
                 ' The offered encounters are re-ordered before the screen compares its order, so only the screen's own

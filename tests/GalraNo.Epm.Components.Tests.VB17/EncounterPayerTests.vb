@@ -61,7 +61,7 @@ Public Class EncounterPayerTests
                 Assert.StartsWith("Test Health Plan" & vbTab & "01/01/1970" & vbTab & "POL1", available)
                 Assert.Equal(personPayer, chosen)
                 Assert.Equal("3011", oPayer.Status)
-                Assert.Equal(payer & " 1 " & person, s.Value("SELECT payer_id || ' ' || cob || ' ' || insured_person_id FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounter, personPayer))
+                Assert.Equal(LCase(payer) & " 1 " & person, s.Value("SELECT payer_id || ' ' || cob || ' ' || insured_person_id FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounter, personPayer))
             Finally
                 s.Exec("DELETE FROM encounter_payer WHERE enc_id = @p0", encounter)
                 s.Exec("DELETE FROM patient_encounter WHERE enc_id = @p0", encounter)

@@ -47,7 +47,7 @@ Public Class Issue59Encounters
                     End Sub, Function(text) "OK")
                 Assert.DoesNotContain(messages, Function(m) m.Contains("uuid") OrElse m.Contains("uniqueidentifier"))
                 Assert.Equal(1, offered)
-                Assert.Equal(payer & " 1", s.Value("SELECT payer_id || ' ' || cob FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounters(1), personPayer))
+                Assert.Equal(LCase(payer) & " 1", s.Value("SELECT payer_id || ' ' || cob FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounters(1), personPayer))
             Finally
                 For Each encounter In encounters
                     s.Exec("DELETE FROM sig_events WHERE source2_id = @p0", encounter)
@@ -98,7 +98,7 @@ Public Class Issue59Encounters
                 Assert.DoesNotContain(messages, Function(m) m.Contains("override policy number"))
                 Assert.Equal("3011", oPayer.Status)
                 For i As Integer = 0 To 1
-                    Assert.Equal(payers(i) & " " & (i + 1), s.Value("SELECT payer_id || ' ' || cob FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounter, personPayers(i)))
+                    Assert.Equal(LCase(payers(i)) & " " & (i + 1), s.Value("SELECT payer_id || ' ' || cob FROM encounter_payer WHERE enc_id = @p0 AND person_payer_id = @p1", encounter, personPayers(i)))
                 Next
             Finally
                 s.Exec("DELETE FROM encounter_payer WHERE enc_id = @p0", encounter)
