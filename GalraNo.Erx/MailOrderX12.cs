@@ -278,7 +278,7 @@ namespace GalraNo.Erx.MailOrder.X12
         }
     }
 
-    /// <summary>Reads an interchange: the separators are taken from its ISA (element at 3, component at 104, segment at 105).</summary>
+    /// <summary>Reads an interchange: the separators are taken from its ISA (element at 3, component and segment after its last element).</summary>
     public class X12MessageReader
     {
         public X12Message GetX12Message(string text)
@@ -288,8 +288,14 @@ namespace GalraNo.Erx.MailOrder.X12
             if (text.Length < 106 || !text.StartsWith("ISA"))
                 throw new FormatException("Not an X12 interchange.");
             char element = text[3];
-            char component = text[104];
-            char segment = text[105];
+            // The component separator (ISA16) and the segment terminator follow the ISA's sixteenth element
+            // separator: at 104 and 105 where each ISA element has its full width, earlier where the reply's
+            // control number (ISA13) is the sender's own without its leading zeros (138's EligibityCheckV2).
+            int isa16 = 0;
+            for (int i = 0; i < 16; i++)
+                isa16 = text.IndexOf(element, isa16) + 1;
+            char component = text[isa16];
+            char segment = text[isa16 + 1];
             TransactionSetHeader ts = null;
             InformationLevel hl = null;
             BenefitInformation eb = null;

@@ -12,13 +12,19 @@ namespace GalraNo.Erx
     {
         readonly XmlDocument mDoc;
 
+        /// <summary>Set for an X12 interchange: the mail-order network's reply to an eligibility request (a 271, or the 997/999 rejecting it).</summary>
+        readonly bool mX12;
+
         public MessageIdentifier(string message)
         {
-            mDoc = MessageXml.Load(message);
+            mX12 = (message ?? string.Empty).TrimStart().StartsWith("ISA", StringComparison.Ordinal);
+            if (!mX12)
+                mDoc = MessageXml.Load(message);
         }
 
         public enumMessageType GetMessageType()
         {
+            if (mX12) return enumMessageType.RX_BENEFIT_RESPONSE;
             XmlElement body = MessageXml.Body(mDoc);
             if (body == null) return enumMessageType.unrecognized;
             return Utility.MessageTypeOf(body.LocalName);
