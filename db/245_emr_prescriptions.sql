@@ -40,7 +40,7 @@ ALTER TABLE drug_mstr ADD COLUMN IF NOT EXISTS generic_name varchar(255);
 ALTER TABLE patient_encounter ADD COLUMN IF NOT EXISTS lock_ind char(1) DEFAULT 'N';
 ALTER TABLE patient_encounter ADD COLUMN IF NOT EXISTS enc_nbr integer;
 ALTER TABLE patient_encounter ADD COLUMN IF NOT EXISTS rendering_provider_id citext;
-ALTER TABLE patient_encounter ADD COLUMN IF NOT EXISTS location_id varchar(36);
+ALTER TABLE patient_encounter ADD COLUMN IF NOT EXISTS location_id uuid;
 
 ALTER TABLE patient ADD COLUMN IF NOT EXISTS no_active_meds_ind char(1);
 

@@ -71,7 +71,7 @@ CREATE TABLE IF NOT EXISTS dur_override_reason (
 );
 
 -- The encounter's referring provider and remarks (shown by the encounter ICD mapping screen).
-ALTER TABLE patient_encounter ADD COLUMN IF NOT EXISTS refer_provider_id varchar(36);
+ALTER TABLE patient_encounter ADD COLUMN IF NOT EXISTS refer_provider_id uuid;
 ALTER TABLE patient_encounter ADD COLUMN IF NOT EXISTS remarks varchar(255);
 ALTER TABLE patient_encounter ADD COLUMN IF NOT EXISTS enc_timestamp_tz integer;
 
