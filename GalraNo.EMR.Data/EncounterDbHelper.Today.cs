@@ -66,7 +66,7 @@ namespace GalraNo.EMR.Data
                     new SmartParam("@enc_id", encId), new SmartParam("@enc_nbr", nbr), new SmartParam("@enterprise_id", values.EnterpriseId),
                     new SmartParam("@practice_id", values.PracticeId), new SmartParam("@person_id", new Guid(values.PersonId)),
                     new SmartParam("@enc_timestamp", values.EncDate), new SmartParam("@provider_id", values.ProviderId ?? string.Empty),
-                    new SmartParam("@location_id", values.LocationId ?? string.Empty));
+                    new SmartParam("@location_id", string.IsNullOrEmpty(values.LocationId) ? (object)DBNull.Value : values.LocationId));
                 values.sEncID = encId.ToString().ToUpper();
                 values.sEncNbr = nbr.ToString();
             }

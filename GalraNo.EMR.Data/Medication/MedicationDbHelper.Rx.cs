@@ -94,7 +94,7 @@ namespace GalraNo.EMR.Data.Medication
                         new SmartParam("@practice_id", data.PracticeId), new SmartParam("@person_id", new Guid(data.PersonId)),
                         new SmartParam("@enc_timestamp", BaseDbHelper.GetLocalDateTime()),
                         new SmartParam("@provider_id", data.EncounterCreatingProviderID ?? data.ProviderId ?? string.Empty),
-                        new SmartParam("@location_id", data.EncounterCreatingLocationID ?? data.LocationId ?? string.Empty));
+                        new SmartParam("@location_id", string.IsNullOrEmpty(data.EncounterCreatingLocationID ?? data.LocationId) ? (object)DBNull.Value : data.EncounterCreatingLocationID ?? data.LocationId));
                     data.EncId = encId.ToString().ToUpper();
                 }
                 if (data.Id == Guid.Empty)
