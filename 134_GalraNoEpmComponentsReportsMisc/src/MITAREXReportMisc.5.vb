@@ -74,8 +74,8 @@ Partial Public Class MITAREXReportMisc
 				End If
 			' From here on, each case runs its CREATE through mcMisc.Process and never tests the
 			' result. The index statement is always prepared and then run after End Select.
-			Case ListItemType.dbReportProviders
-				' provider_id is declared null here. other_tab_ind is carried as a second column
+			Case ListItemType.dbReportProviders, ReportTempTbls.mmReferPhysTempTbl
+				' Providers, and the report filters' referring providers. provider_id is declared null here. other_tab_ind is carried as a second column
 				' but is not part of the index key built below.
 				ObjectsArray(1).Sql = mcODBC.CreateTempTableConversion(sName, Nothing) & " (provider_id uniqueidentifier null, other_tab_ind char(1) null) " & mcODBC.CreateTempTableOnCommitPreserveRows()
 				ReturnValue = mcMisc.Process(mcODBC.DBExecManyTS(ObjectsArray, False, False))
