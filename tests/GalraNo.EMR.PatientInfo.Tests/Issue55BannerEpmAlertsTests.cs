@@ -1,5 +1,4 @@
 using System;
-using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -67,9 +66,8 @@ namespace GalraNo.EMR.PatientInfo.Tests
         private static string[] Hover()
         {
             Database.Workstation();
-            // The EPM alerts name the INI file "NGConfig.ini" (the workstation holds it under both spellings).
-            string windows = Environment.GetEnvironmentVariable("WINDIR");
-            File.Copy(Path.Combine(windows, "NGConfig.INI"), Path.Combine(windows, "NGConfig.ini"), true);
+            // The Windows folder that db/setup.sh fills, whose INI file the EPM alerts name "NGConfig.ini".
+            Environment.SetEnvironmentVariable("WINDIR", "/var/lib/galrano/windows");
             new PatientInfoBarSettings { UserId = Database.User, PracticeId = Database.Practice, IsEnabled = true, ShowEPMAlerts = true }.Save();
             var token = new Mock<IUserAccessToken>();
             token.Setup(t => t.ViewAccess(It.IsAny<string>(), It.IsAny<int>())).Returns(true);

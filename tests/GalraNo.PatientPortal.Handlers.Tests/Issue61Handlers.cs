@@ -10,10 +10,10 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
-    // Issue 61 item 1: a waiting message of each of these four types is handed to its 138 handler through the handler
-    // list the queue processors load (the handler is made with the (config, message, bool) constructor), as in
-    // PortalSavesIssue54aTests; a referral notice of each kind for a patient of the practice is then processed and taken
-    // off the queue.
+    // Issue 61 item 1: a waiting referral notice (REF-EMAIL) is handed to its 138 handler through the handler list the
+    // queue processors load (the handler is made with the (config, message, bool) constructor), as in
+    // PortalSavesIssue54aTests; a notice of each kind for a patient of the practice is processed and taken off the
+    // queue (the other three types: Issue61Rx, Issue61RxServer, Issue61Statements).
     public class Issue61Handlers : IDisposable
     {
         private const string Dsn = "Interface58UD2";
@@ -68,12 +68,8 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         }
 
         [Fact]
-        public void EachTypeIsTakenByItsHandlerAndReferralNoticesAreProcessed()
+        public void ReferralNoticesAreTakenByTheirHandlerAndProcessed()
         {
-            Assert.IsType<GalraNo.NextMD.MessageHandlers.EligibityCheckV2>(Handler("RX270V2", "ISA"));
-            Assert.IsType<GalraNo.NextMD.MessageHandlers.LanteToMedHistory>(Handler("RXMEDHIST", "<Message/>"));
-            Assert.IsType<GalraNo.GaldaRel.MessageHandlers.OnlineStatements>(Handler("STATEMENTS", "<GaldaRelStatement/>"));
-
             foreach (string notice in new[] { "<ReferralSentNotificationData><PatientId>" + Person + "</PatientId></ReferralSentNotificationData>",
                 "<Referral><ReferralReceivedNotificationData><PatientId>" + Person + "</PatientId></ReferralReceivedNotificationData></Referral>" })
             {
