@@ -423,13 +423,15 @@ L1:
             sQueryData = vbTab & aDBResults(1, iRow) & vbTab & aDBResults(2, iRow) & vbTab & aDBResults(3, iRow) & vbTab & _
              aDBResults(4, iRow) & vbTab & aDBResults(5, iRow) & vbTab & aDBResults(6, iRow) & vbTab & aDBResults(7, iRow) & _
                 vbTab
-            ' Columns 8 to 14 are filled only when a directory match exists. Unmatched rows stop
-            ' after column 7.
+            ' Columns 8 to 14 are filled only when a directory match exists. Unmatched rows get them
+            ' empty, so the row still has all fifteen columns.
             If sr IsNot Nothing Then
                 sQueryData = sQueryData & sr.GetDirectoryEntry().NativeGuid & vbTab & _
                 sr.GetDirectoryEntry.Properties.Item("sAMAccountName").Value & vbTab & _
                 sr.GetDirectoryEntry.Properties.Item("givenName").Value & vbTab & _
                 sr.GetDirectoryEntry.Properties.Item("sn").Value & vbTab & sLDAPDomain & vbTab & sLDAPDC & vbTab & sLDAPUPN
+            Else
+                sQueryData = sQueryData & StrDup(6, vbTab)
             End If
 
             lstLDAPObjects.AddItem(sQueryData, -333)
