@@ -425,10 +425,10 @@ Friend Class frmZipCode
 
                     ' Columns 4 and 5 (county and country) are written as codes. State gets no
                     ' format here.
-                    cTransType.FormatCol(4) = TransTypeFormat.mmFormatText
+                    cTransType.FormatCol(4) = TransTypeFormat.mmFormatBlanktoNullComposite
                     vParams(5) = cboCountry
 
-                    cTransType.FormatCol(5) = TransTypeFormat.mmFormatText
+                    cTransType.FormatCol(5) = TransTypeFormat.mmFormatBlanktoNullComposite
                     'Use Signature
                     cTransType.Signature = SignatureFormat.mmSigFull
 
@@ -456,10 +456,10 @@ Friend Class frmZipCode
                     vParams(3) = cboState
                     vParams(4) = cboCounty
 
-                    cTransType.FormatCol(4) = TransTypeFormat.mmFormatText
+                    cTransType.FormatCol(4) = TransTypeFormat.mmFormatBlanktoNullComposite
                     vParams(5) = cboCountry
 
-                    cTransType.FormatCol(5) = TransTypeFormat.mmFormatText
+                    cTransType.FormatCol(5) = TransTypeFormat.mmFormatBlanktoNullComposite
                     vParams(7) = txtAreaCode
 
                     cTransType.Signature = SignatureFormat.mmSigFull
