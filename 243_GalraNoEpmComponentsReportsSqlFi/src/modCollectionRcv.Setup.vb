@@ -123,7 +123,7 @@ Partial Module modCollectionRcv
         '2 to 22. Each type's line items (summed, with their age: the aging statements) and unapplied amounts.
         iStep = 1
         For Each sType In asTypes
-            sAmt = IIf(sType = "A", "td.adj_amt", "td.paid_amt").ToString()
+            sAmt = IIf(sType = "C", "td.paid_amt", "td.adj_amt").ToString()
             gacTransTS(iStep + 1).Sql = GetPatientTransactionSQL(sType, sTbl, bPrimaryPayer, "pat_amt", "sum(" & sAmt & ")")
             gacTransTS(iStep + 2).Sql = GetInsuranceTransactionSQL(sType, sTbl, bPrimaryPayer, "ins_amt, pat_amt", "sum(" & sAmt & ")")
             gacTransTS(iStep + 3).Sql = GetInvoiceTransactionSQL(sType, sTbl, "pat_amt", "sum(" & sAmt & ")")

@@ -175,7 +175,7 @@ Friend Module modMonthlyTransSql
             gcODBC.GetDBConvert("c.outsource_date", "char(8)", "YYYYMMDD") & ", c.outsource_agency_id, td.deduct_amt, t.type, t.tran_code_id, " &
             IIf(bTranCode, "c.amt", "null").ToString() & ", " &
             "t.trans_id, CASE WHEN t.type = 'A' THEN t.trans_id END, CASE WHEN t.type = 'A' THEN td.adj_amt END, CASE WHEN t.type = 'C' THEN t.trans_id END, " &
-            "CASE WHEN t.type = 'C' THEN td.paid_amt END, CASE WHEN t.type = 'R' THEN t.trans_id END, CASE WHEN t.type = 'R' THEN td.paid_amt END, " &
+            "CASE WHEN t.type = 'C' THEN td.paid_amt END, CASE WHEN t.type = 'R' THEN t.trans_id END, CASE WHEN t.type = 'R' THEN td.adj_amt END, " &
             "isnull(td.paid_amt,0) + isnull(td.adj_amt,0) "
         sSQL = sSQL & "FROM trans_detail td JOIN transactions t ON td.trans_id = t.trans_id LEFT OUTER JOIN charges c ON td.charge_id = c.charge_id " &
             "LEFT OUTER JOIN patient_encounter pe ON td.source_id = pe.enc_id and td.source_type = 'V' " &

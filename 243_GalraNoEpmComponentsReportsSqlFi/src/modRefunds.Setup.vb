@@ -11,7 +11,7 @@ Partial Module modRefunds
 
     ''' <summary>
     ''' The refunds report: one row per line item of each refund (transactions of type 'R' and their
-    ''' trans_detail rows, the refunded amount paid_amt), built as modLineItemTransSql builds the line item
+    ''' trans_detail rows, the refunded amount adj_amt), built as modLineItemTransSql builds the line item
     ''' reports, with the steps numbered as its columns (NGSetupRefunds2) name them: besides the payments
     ''' report's steps, 8 the refund's address and 9 its vendor's user-defined fields, 115 the policy number
     ''' and 116 the refund address's county, which move the payments report's steps from 115 on by two.
@@ -26,7 +26,7 @@ Partial Module modRefunds
             "refund_state varchar(3) null, refund_zip char(9) null, refund_country_id uniqueidentifier null, refund_county_id uniqueidentifier null, refund_county_desc varchar(100) null, " &
             "resubmission_reference_nbr varchar(50) null, refund_ud_field1 varchar(50) null, refund_ud_field2 varchar(50) null, refund_ud_field3 varchar(50) null, refund_ud_field4 varchar(50) null, " &
             "refund_ud_field5 varchar(50) null, refund_ud_field6 varchar(50) null, refund_ud_field7 varchar(50) null, refund_ud_field8 varchar(50) null, refund_ud_field9 varchar(50) null, " &
-            "refund_ud_field10 varchar(50) null", "td.paid_amt")
+            "refund_ud_field10 varchar(50) null", "td.adj_amt")
         sTbl = gacTempTbls(1).TempTblName
 
         gacTransTS(8).Sql = LineItemUpdate(sTbl, "refund_to_name = t.refund_to_name~ refund_address_line1 = t.refund_address_line1~ refund_address_line2 = t.refund_address_line2~ " &

@@ -6,7 +6,7 @@ Partial Module modRsnCodeLnItm
     ''' The payments (sType 'C'), adjustments ('A') or refunds ('R') with their reason codes by line item: one row
     ''' per reason code linked to each line item (reason_code_links of type 'D', as the line item's reason codes are
     ''' kept) of each transaction of the type, or one without a reason code for a line item that has none; its
-    ''' amount in paid_amt (the adjustment's adj_amt), its trans_id the break between line items. Built as
+    ''' amount in paid_amt (the adjustment's or refund's adj_amt), its trans_id the break between line items. Built as
     ''' modLineItemTransSql builds the line item reports, with the steps numbered as its columns (SetupRptColumns)
     ''' name them: besides the payments report's steps (moved to its numbers), 8 the refund's address, 23 the
     ''' reason code, 89 the sliding fee adjustment, 90 and 91 the reason code's subgroups, 103 the family size
@@ -31,7 +31,7 @@ Partial Module modRsnCodeLnItm
             "sliding_fee_sched_dtl_desc varchar(100) null, hist_family_size_nbr integer null, hist_family_income numeric(19,2) null, percentage_discount numeric(19,2) null, " &
             "family_size_nbr integer null, family_income numeric(19,2) null, refused_to_report_ind char(1) null, refund_address_line1 varchar(55) null, refund_address_line2 varchar(55) null, " &
             "refund_city varchar(35) null, refund_state varchar(3) null, refund_zip char(9) null, refund_country_id uniqueidentifier null, refund_county_id uniqueidentifier null, " &
-            "refund_county_desc varchar(100) null, resubmission_reference_nbr varchar(50) null", IIf(sType = "A", "td.adj_amt", "").ToString(), "fin")
+            "refund_county_desc varchar(100) null, resubmission_reference_nbr varchar(50) null", IIf(sType = "A" Or sType = "R", "td.adj_amt", "").ToString(), "fin")
         sTbl = gacTempTbls(1).TempTblName
 
         ' The payments report's steps at this report's numbers.

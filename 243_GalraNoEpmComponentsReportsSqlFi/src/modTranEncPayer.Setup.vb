@@ -5,7 +5,7 @@ Partial Module modTranEncPayer
     ''' <summary>
     ''' The payments (sType 'C'), adjustments ('A') or refunds ('R') by the encounter's primary payer: one row per
     ''' line item of each transaction of the type on an encounter, its amount in tran_amt (the line item's paid or,
-    ''' for an adjustment, adjusted amount), its payer and financial class (and the payer and financial class tabs)
+    ''' for an adjustment or refund, adjusted amount), its payer and financial class (and the payer and financial class tabs)
     ''' the encounter's primary payer's, or self-pay where the encounter has none. Built as modLineItemTransSql
     ''' builds the line item reports, with the steps numbered as its columns (NGSetupTransactionEncounterPayersCols)
     ''' name them: besides the payments report's steps (moved to its numbers), 8 the refund's address, 9 its
@@ -34,7 +34,7 @@ Partial Module modTranEncPayer
             "refund_county_id uniqueidentifier null, refund_county_desc varchar(100) null, refund_ud_field1 varchar(50) null, refund_ud_field2 varchar(50) null, refund_ud_field3 varchar(50) null, " &
             "refund_ud_field4 varchar(50) null, refund_ud_field5 varchar(50) null, refund_ud_field6 varchar(50) null, refund_ud_field7 varchar(50) null, refund_ud_field8 varchar(50) null, " &
             "refund_ud_field9 varchar(50) null, refund_ud_field10 varchar(50) null, resubmission_reference_nbr varchar(50) null, rental_ind char(1) null",
-            IIf(sType = "A", "td.adj_amt", "td.paid_amt").ToString(), "fin")
+            IIf(sType = "A" Or sType = "R", "td.adj_amt", "td.paid_amt").ToString(), "fin")
         sTbl = gacTempTbls(1).TempTblName
 
         ' The payments report's steps at this report's numbers.

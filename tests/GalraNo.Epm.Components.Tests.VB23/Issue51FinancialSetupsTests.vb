@@ -38,7 +38,7 @@ Public Class Issue51FinancialSetupsTests
             Exec("INSERT INTO transactions (trans_id, practice_id, source_id, source_type, batch_nbr, batch_date, person_id, insured_person_id, payer_id, tran_date, type, tran_amt, source, post_ind, post_date, tracking_desc_40, created_by, refund_to_name) " &
                  "VALUES (@p0, @p1, @p2, 'V', '0001', @p3, @p4, @p4, @p5, @p3, @p8, @p6, 'T', 'Y', @p3, @p7, 9551, @p9)",
                  trans, Practice, New Guid(Visit), CStr(p(2)), New Guid(Cora), New Guid(Payer), p(3), "Tran " & n, p(4), If(CStr(p(4)) = "R", "Acme Refunds", Nothing))
-            Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, " & If(CStr(p(4)) = "A", "adj_amt", "paid_amt") & ", post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
+            Exec("INSERT INTO trans_detail (trans_id, charge_id, practice_id, source_id, source_type, " & If(CStr(p(4)) = "C", "paid_amt", "adj_amt") & ", post_ind) VALUES (@p0, @p1, @p2, @p3, 'V', @p4, 'Y')",
                  trans, New Guid("f" & New String(CStr(p(1))(0), 7) & "-0000-0000-0000-000000009551"), Practice, New Guid(Visit), p(3))
         Next
         Session(Practice, Enterprise)
