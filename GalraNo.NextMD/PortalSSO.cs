@@ -174,9 +174,9 @@ namespace GalraNo.GaldaRel.Practice
     public class GaldaRelPatientPracticeCollection : List<GaldaRelPatientPractice>
     { }
 
-    /// <summary>A person of a single sign-on practice, with the portal practice it is enrolled through.</summary>
+    /// <summary>A person of a single sign-on practice, with the portal practice it is enrolled through; e-mailed as a legacy patient (its profile's address).</summary>
     [Serializable]
-    public partial class GaldaRelPatient : NextMDPatient
+    public partial class GaldaRelPatient : NextMDPatient, iLegacyGaldaRelPatient
     {
         public GaldaRelPatient()
         {

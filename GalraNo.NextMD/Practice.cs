@@ -110,8 +110,14 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>A practice of the client database (table practice).</summary>
     [Serializable]
-    public partial class GaldaRelPractice : NGWebObject
+    public partial class GaldaRelPractice : NGWebObject, ICloneable
     {
+        /// <summary>A copy (the practice screen edits one of the session's practice).</summary>
+        public object Clone()
+        {
+            return MemberwiseClone();
+        }
+
         public GaldaRelPractice()
         {
             EnterpriseId = PracticeId = NxEnterpriseId = NxSystemId = HomeLinkUrl = FromEmail = EmailAlias = string.Empty;
@@ -326,8 +332,14 @@ namespace GalraNo.GaldaRel.Practice
 
     /// <summary>An enterprise of the client database (table enterprise).</summary>
     [Serializable]
-    public class GaldaRelEnterprise : NGWebObject
+    public class GaldaRelEnterprise : NGWebObject, ICloneable
     {
+        /// <summary>A copy (the practice screen edits one of the session's enterprise).</summary>
+        public object Clone()
+        {
+            return MemberwiseClone();
+        }
+
         public GaldaRelEnterprise()
         {
             ClientServiceVersion = string.Empty;

@@ -40,6 +40,12 @@ namespace GalraNo.GaldaRel.Practice
         public List<RosettaInterfaces> RosettaInterfaces { get; set; }
 
         public RosettaInterfaces PHRRosettaInterface { get; set; }
+
+        // The texts the practice screen edits on the practice (its disclaimers and welcome message).
+        public string AppointmentsDisclaimer { get; set; }
+        public string CommunicationsDisclaimer { get; set; }
+        public string MedicationRenewalDisclaimer { get; set; }
+        public string WelcomeMessage { get; set; }
     }
 
     public partial class GaldaRelLocation

@@ -198,6 +198,12 @@ namespace GalraNo.GaldaRel.Practice
             get { return Find(t => t.TextItem == item); }
         }
 
+        /// <summary>The text at that place in the list (so that [0] is the first text, not the item numbered 0).</summary>
+        public new GaldaRelPracticeWebText this[int index]
+        {
+            get { return base[index]; }
+        }
+
         public GaldaRelPracticeWebTextCollection(ClientDatabaseConnection cdb, string nxPracticeId, GaldaRelPracticeWebTextItems item)
             : base(cdb, "SELECT * FROM practice_web_text WHERE nx_practice_id = @nx_practice_id AND text_id = @text_id AND (delete_ind = 'N' OR delete_ind IS NULL)",
                 new SmartParam("@nx_practice_id", nxPracticeId), new SmartParam("@text_id", (int)item))

@@ -57,6 +57,7 @@ CREATE TABLE IF NOT EXISTS nx_audit_log_type (
 
 CREATE TABLE IF NOT EXISTS nx_payment_provider (
     row_id                  varchar(36) NOT NULL PRIMARY KEY,
+    name                    varchar(100),
     nx_practice_id          varchar(36),
     merchant_account_number varchar(60),
     delete_ind              char(1) DEFAULT 'N',

@@ -2,7 +2,6 @@
 -- for the payment provider whose id is the empty Guid, "no payment provider" (nx_payment_provider, db/301: the
 -- screen lists the providers by name, and this one, in use for nothing, has no settings of its own), and it loads
 -- and saves the practice's default responses (GalraNo.NextMD/PortalDefaultResponses.cs).
-ALTER TABLE nx_payment_provider ADD COLUMN IF NOT EXISTS name varchar(100);
 INSERT INTO nx_payment_provider (row_id, name, delete_ind)
 SELECT '00000000-0000-0000-0000-000000000000', 'None', 'N'
 WHERE NOT EXISTS (SELECT 1 FROM nx_payment_provider WHERE row_id = '00000000-0000-0000-0000-000000000000');

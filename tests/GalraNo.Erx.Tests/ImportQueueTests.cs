@@ -95,7 +95,6 @@ namespace GalraNo.Erx.Tests
             File.WriteAllText(Path.Combine(Folder, "QueueProcessor.Plugins.txt"), "GalraNo.SureScripts.Plugins.Import.dll");
             File.WriteAllText(Path.Combine(Folder, "GaldaRelServices.dat"),
                 "<config><dsns><dsn name=\"" + Dsn + "\" uid=\"" + User + "\" pwd=\"" + System.Security.SecurityElement.Escape(Password) + "\" is_production=\"true\" /></dsns></config>");
-            Exec("INSERT INTO nextmd_db_version (version_number) VALUES ('5.8.0.51')");
             Config("SITE_ID", Site);
             Config("SS_MSG_IMPORT_URL", m_Server.Url);
             Config("SS_MSG_EXPORT_URL", m_Server.Url);
@@ -136,7 +135,6 @@ namespace GalraNo.Erx.Tests
 
         private static void Clean()
         {
-            Exec("DELETE FROM nextmd_db_version WHERE version_number = '5.8.0.51'");
             Exec("DELETE FROM surescripts_config WHERE config_id IN ('SITE_ID', 'SS_MSG_IMPORT_URL', 'SS_MSG_EXPORT_URL')");
             Exec("DELETE FROM surescripts_msg_export WHERE message_id = @a", new SmartParam("@a", OutID));
             Exec("DELETE FROM configuration_options WHERE app_name = '' AND instance_name = @instance", new SmartParam("@instance", Environment.MachineName));

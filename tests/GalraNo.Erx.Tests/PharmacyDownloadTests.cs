@@ -30,7 +30,6 @@ namespace GalraNo.Erx.Tests
         {
             m_Server = server;
             Clean();
-            Exec("INSERT INTO nextmd_db_version (version_number) VALUES ('5.8.0.51')");
             Config("SITE_ID", "ERXTST-SITE");
             Config("SS_MSG_EXPORT_URL", m_Server.Url);
             Config("ENABLE_AUTO_PHARMACY_DOWNLOAD", "True");
@@ -58,7 +57,6 @@ namespace GalraNo.Erx.Tests
 
         private static void Clean()
         {
-            Exec("DELETE FROM nextmd_db_version WHERE version_number = '5.8.0.51'");
             Exec("DELETE FROM surescripts_config WHERE config_id IN ('SITE_ID', 'SS_MSG_EXPORT_URL', 'ENABLE_AUTO_PHARMACY_DOWNLOAD')");
             Exec("DELETE FROM configuration_options WHERE app_name = '' AND instance_name = @instance", new SmartParam("@instance", Environment.MachineName));
             Exec("DELETE FROM erx_pharmacy_mstr WHERE ncpdp_id = @ncpdp", new SmartParam("@ncpdp", "9900001"));

@@ -1,7 +1,6 @@
 using System;
 using System.Diagnostics;
 using System.IO;
-using System.Net;
 using System.Net.Sockets;
 using System.Threading;
 using GalraNo.Core;
@@ -16,10 +15,10 @@ using Xunit;
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
     // Issue 61 item 1: a practice's mail-order eligibility requests (RX270V2) through both sides of the 138 handler, as
-    // the export queue (140's LanteToExportQueue) runs them: the server side records each request and posts it to the
-    // mail-order network at the clearing house row's test URL, here the stand-in stubs/MailOrderEligibility (started
-    // on a free port with a members file holding one of the two patients); the client side writes the 271 it gets back
-    // to patient_eligibility, which is read back for both patients.
+    // the export queue (140's LanteToExportQueue) runs them, on the schema version and clearing house rows that db/599
+    // ships: the server side records each request and posts it to the mail-order network at clearing house '2', the
+    // stand-in stubs/MailOrderEligibility on the README's port 8270 (with a members file holding one of the two
+    // patients); the client side writes the 271 it gets back to patient_eligibility, read back for both patients.
     public class Issue61RxServer : IDisposable
     {
         private const string Dsn = "Interface58UD2";
@@ -27,7 +26,6 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Password = "<password>";
         private const string PortalGuid = "A008110D-5C45-4753-A286-0C88DAD7526A";
         private const string Practice = "I61RXS";
-        private const string Version = "5.8.0.64";
         private static readonly string[] Persons = { "61630000-0000-4000-8000-0000000000E1", "61630000-0000-4000-8000-0000000000E2" };
 
         private readonly Process m_Network;
@@ -40,10 +38,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                 "COVERED\tCORA\t19750412\t62704\tPBM63\tMAILWAY PBM\tMBR6301\tPLAN63\tSILVER PLAN\tGRP63\tGROUP 63\t610063\tPCN63\tY\tY\n");
             string here = AppDomain.CurrentDomain.BaseDirectory;
             string exe = Path.GetFullPath(Path.Combine(here, "..", "..", "..", "..", "..", "stubs", "MailOrderEligibility", "bin", "Release", "net48", "MailOrderEligibility.exe"));
-            var probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            int port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
+            const int port = 8270;
             m_Network = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" {1} \"{2}\"", exe, port, m_Members)) { UseShellExecute = false });
             for (int i = 0; ; i++)
             {
@@ -57,12 +52,6 @@ namespace GalraNo.PatientPortal.Handlers.Tests
                     Assert.True(i < 100, "The mail-order eligibility stand-in did not start on port " + port);
                     Thread.Sleep(200);
                 }
-            }
-            using (var db = Db())
-            {
-                db.ExecuteNonQuery("INSERT INTO nextmd_db_version (version_number) VALUES (@v)", new SmartParam("@v", Version));
-                db.ExecuteNonQuery("INSERT INTO rxh_clearinghouses (id, name, test_url) VALUES ('2', 'MAIL ORDER 5010', @url)",
-                    new SmartParam("@url", "http://127.0.0.1:" + port + "/eligibility"));
             }
         }
 
@@ -80,8 +69,6 @@ namespace GalraNo.PatientPortal.Handlers.Tests
             {
                 db.ExecuteNonQuery("DELETE FROM portal_message WHERE nx_practice_id = @p", new SmartParam("@p", Practice));
                 db.ExecuteNonQuery("DELETE FROM rxh_eligibilities WHERE nx_practice_id = @p", new SmartParam("@p", Practice));
-                db.ExecuteNonQuery("DELETE FROM rxh_clearinghouses WHERE id = '2'");
-                db.ExecuteNonQuery("DELETE FROM nextmd_db_version WHERE version_number = @v", new SmartParam("@v", Version));
                 foreach (string person in Persons)
                     db.ExecuteNonQuery("DELETE FROM patient_eligibility WHERE person_id = @id", new SmartParam("@id", person));
             }

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Runtime.InteropServices;
 using GalraNo.NextMD;
 using Xunit;
@@ -44,7 +45,9 @@ namespace GalraNo.PatientPortal.Screens2.Tests
         [Fact]
         public void ThePracticeSetupOpens()
         {
-            Assert.Contains("frmPractices", PortalHost.Run(s => s.EditPractice()));
+            List<string> opened = PortalHost.Run(s => s.EditPractice());
+            Assert.Contains("frmPractices", opened);
+            Assert.DoesNotContain("MessageBoxForm", opened);
         }
 
         // Online form templates: the template sets editor.
