@@ -18,7 +18,7 @@ Public Class Issue65ZipNoCountyTests
 
     Private Sub Clean()
         Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("Issue65ZipNoCountyTests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
-            db.ExecuteNonQuery("DELETE FROM zip_mstr WHERE zip IN ('" & Zips(0) & "', '" & Zips(1) & "')")
+            db.ExecuteNonQuery("DELETE FROM zip_mstr WHERE zip IN (@a, @b)", New GalraNo.Data.SmartParam("@a", Zips(0)), New GalraNo.Data.SmartParam("@b", Zips(1)))
         End Using
     End Sub
 
