@@ -37,6 +37,7 @@ Public Class Issue59ZipCountryTests
         Dim usa = m_Session.Value("SELECT mstr_list_item_id FROM mstr_lists WHERE mstr_list_type = 'country' AND mstr_list_item_desc = 'USA'")
         For Each sZip In Zips
             Dim filled As Boolean = False
+            Dim dialog As Form = Nothing
             Dim shown = EpmSession.Messages(
                 Sub()
                     Dim oLookup As New MITAREXZipCode(m_Session.Misc, m_Session.ODBC, m_Session.EventSettings, m_Session.PlayBook)
@@ -48,9 +49,12 @@ Public Class Issue59ZipCountryTests
                     oLookup.NextFocus = New TextBox()
                     oLookup.Zip.Text = sZip
                     oLookup.ProcessZip()
+                    ' The dialog is disposed here, on its own thread: Mono's finalizer fails to dispose a dialog that had an owner.
+                    If dialog IsNot Nothing Then dialog.Dispose()
                 End Sub,
                 Sub(form)
                     If form.Text <> "Add Zip Code Information" Then form.Close() : Return
+                    dialog = form
                     If filled Then Return
                     filled = True
                     form.Controls.Find("txtCity", True)(0).Text = "Newtown T159"

@@ -34,6 +34,7 @@ Public Class Issue65ZipNoCountyTests
         Dim countries = {"USA", "Mexico"}
         For i As Integer = 0 To 1
             Dim filled As Boolean = False
+            Dim dialog As Form = Nothing
             Dim iZip As Integer = i
             Dim shown = EpmSession.Messages(
                 Sub()
@@ -46,9 +47,12 @@ Public Class Issue65ZipNoCountyTests
                     oLookup.NextFocus = New TextBox()
                     oLookup.Zip.Text = Zips(iZip)
                     oLookup.ProcessZip()
+                    ' The dialog is disposed here, on its own thread: Mono's finalizer fails to dispose a dialog that had an owner.
+                    If dialog IsNot Nothing Then dialog.Dispose()
                 End Sub,
                 Sub(form)
                     If form.Text <> "Add Zip Code Information" Then form.Close() : Return
+                    dialog = form
                     ' A dialog that OK left open is closed, its changes not saved.
                     If filled Then form.Close() : Return
                     filled = True

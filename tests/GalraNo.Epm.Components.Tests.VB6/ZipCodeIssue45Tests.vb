@@ -48,6 +48,7 @@ Public Class ZipCodeIssue45Tests
         Dim zipBox As New MITAREXMaskedTextBoxEx(), cityBox As New TextBox()
         Dim bProcessed As Boolean
         Dim filled As Boolean = False
+        Dim dialog As Form = Nothing
         Dim shown = EpmSession.Messages(
             Sub()
                 Dim oLookup As New MITAREXZipCode(m_Session.Misc, m_Session.ODBC, m_Session.EventSettings, m_Session.PlayBook)
@@ -59,9 +60,12 @@ Public Class ZipCodeIssue45Tests
                 oLookup.NextFocus = New TextBox()
                 zipBox.Text = Zip
                 bProcessed = oLookup.ProcessZip()
+                ' The dialog is disposed here, on its own thread: Mono's finalizer fails to dispose a dialog that had an owner.
+                If dialog IsNot Nothing Then dialog.Dispose()
             End Sub,
             Sub(form)
                 If form.Text <> "Add Zip Code Information" Then form.Close() : Return
+                dialog = form
                 If filled Then Return
                 filled = True
                 fill(form)

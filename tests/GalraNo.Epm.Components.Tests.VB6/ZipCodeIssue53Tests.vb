@@ -50,6 +50,7 @@ Public Class ZipCodeIssue53Tests
             Dim bProcessed As Boolean
             Dim listed As New List(Of String)
             Dim filled As Boolean = False
+            Dim dialog As Form = Nothing
             Dim iZip As Integer = i
             Dim shown = EpmSession.Messages(
                 Sub()
@@ -62,9 +63,12 @@ Public Class ZipCodeIssue53Tests
                     oLookup.NextFocus = New TextBox()
                     zipBox.Text = Zips(iZip)
                     bProcessed = oLookup.ProcessZip()
+                    ' The dialog is disposed here, on its own thread: Mono's finalizer fails to dispose a dialog that had an owner.
+                    If dialog IsNot Nothing Then dialog.Dispose()
                 End Sub,
                 Sub(form)
                     If form.Text <> "Add Zip Code Information" Then form.Close() : Return
+                    dialog = form
                     If filled Then Return
                     filled = True
                     Dim cboState = CType(form.Controls.Find("cboState", True)(0), MITAREXComboEx)
