@@ -498,7 +498,7 @@ namespace GalraNo.GaldaRel.Practice
         public GaldaRelEnterpriseCollection(ClientDatabaseConnection cdb, string enterpriseId)
         {
             using (DBCommand cmd = cdb.CreateDBCommand(
-                "SELECT enterprise_id, enterprise_name, client_service_version FROM enterprise WHERE enterprise_id = @enterprise_id",
+                "SELECT enterprise_id, enterprise_name, client_service_version, primary_notification_email, secondary_notification_email FROM enterprise WHERE enterprise_id = @enterprise_id",
                 new SmartParam("@enterprise_id", enterpriseId)))
             {
                 LoadFromDatabase(cdb, cmd);

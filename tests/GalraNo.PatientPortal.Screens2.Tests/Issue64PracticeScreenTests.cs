@@ -73,5 +73,26 @@ namespace GalraNo.PatientPortal.Screens2.Tests
                 Assert.Equal("PA64 thanks|General|Thank you.", response.Name + "|" + response.SubCategory + "|" + response.Value);
             }
         }
+
+        // Issue 68: the practice screen's enterprise shows the notification addresses the enterprise holds, and a save
+        // with one of them changed keeps the other.
+        [Fact]
+        public void TheEnterpriseKeepsItsNotificationAddressesThroughTheScreen()
+        {
+            using (ClientDatabaseConnection cdb = PortalHost.Connect())
+            {
+                cdb.ExecuteNonQuery("UPDATE enterprise SET primary_notification_email = 'a@pa68.example', secondary_notification_email = 'b@pa68.example' WHERE enterprise_id = @id",
+                    new SmartParam("@id", PortalHost.EnterpriseId));
+                object model = Fetch(cdb);
+                GaldaRelEnterprise enterprise = Get<GaldaRelEnterprise>(model, "CurrentEnterprise");
+                Assert.Equal("a@pa68.example b@pa68.example", enterprise.PrimaryNotificationEmail + " " + enterprise.SecondaryNotificationEmail);
+
+                enterprise.PrimaryNotificationEmail = "c@pa68.example";
+                model.GetType().GetProperty("CurrentUser").SetValue(model, EmrUsersCollection.LoadUser(cdb, PortalHost.UserId), null);
+                model.GetType().GetMethod("Save").Invoke(model, new object[] { cdb });
+                Assert.Equal("c@pa68.example b@pa68.example", cdb.ExecuteSmartValue(
+                    "SELECT primary_notification_email || ' ' || secondary_notification_email FROM enterprise WHERE enterprise_id = @id", new SmartParam("@id", PortalHost.EnterpriseId)).GetString());
+            }
+        }
     }
 }
