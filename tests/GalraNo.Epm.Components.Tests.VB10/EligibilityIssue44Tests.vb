@@ -33,6 +33,8 @@ Public Class EligibilityIssue44Tests
                 Dim shown As New List(Of String)
                 EpmSession.Messages(Sub() oEligRef.SubmitBatchInquiry(EligRefSearchType.ngEligRefEligibility, EligRefSubmitFrom.ngFromEncounter),
                     Sub(form)
+                        ' The submission's DoEvents lets the driver see the dialog again while OK runs.
+                        If shown.Contains(form.Name) Then Exit Sub
                         shown.Add(form.Name)
                         UiDriver.Find(Of Button)(form, "cmdOK").PerformClick()
                     End Sub)
