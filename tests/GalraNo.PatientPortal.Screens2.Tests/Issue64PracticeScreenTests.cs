@@ -81,8 +81,8 @@ namespace GalraNo.PatientPortal.Screens2.Tests
         {
             using (ClientDatabaseConnection cdb = PortalHost.Connect())
             {
-                cdb.ExecuteNonQuery("UPDATE enterprise SET primary_notification_email = 'a@pa68.example', secondary_notification_email = 'b@pa68.example' WHERE enterprise_id = @id",
-                    new SmartParam("@id", PortalHost.EnterpriseId));
+                cdb.ExecuteNonQuery("UPDATE enterprise SET primary_notification_email = @primary, secondary_notification_email = @secondary WHERE enterprise_id = @id",
+                    new SmartParam("@primary", "a@pa68.example"), new SmartParam("@secondary", "b@pa68.example"), new SmartParam("@id", PortalHost.EnterpriseId));
                 object model = Fetch(cdb);
                 GaldaRelEnterprise enterprise = Get<GaldaRelEnterprise>(model, "CurrentEnterprise");
                 Assert.Equal("a@pa68.example b@pa68.example", enterprise.PrimaryNotificationEmail + " " + enterprise.SecondaryNotificationEmail);
