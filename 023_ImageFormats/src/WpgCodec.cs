@@ -32,8 +32,8 @@ namespace ImageFormats
       igPage = new ImGearRasterPage((int) wpgHeader.fp, (int) wpgHeader.b, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), channelDepths, false);
       ImGearResolution igResolution = default(ImGearResolution);
       igResolution.Units = ImGearResolutionUnits.INCHES;
-      igResolution.XNumerator = (int) wpgHeader.fr;
-      igResolution.YNumerator = (int) wpgHeader.e;
+      igResolution.XNumerator = wpgHeader.f == (byte) 1 ? (int) wpgHeader.fn.hres : (int) wpgHeader.fo.hres;
+      igResolution.YNumerator = wpgHeader.f == (byte) 1 ? (int) wpgHeader.fn.vres : (int) wpgHeader.fo.vres;
       igResolution.XDenominator = igResolution.YDenominator = 1;
       igPage.DIB.ImageResolution = (IImGearResolution) igResolution;
       igPage.Metadata.Child = (ImGearMetadataNode) ((FormatInfoBase) wpgHeader).Metadata;
