@@ -59,13 +59,13 @@ namespace GalraNo.Epm.Components.PrintDocuments
             {
                 detail = statementDetails[i];
 
-                // Only an encounter header that falls exactly at index 34 is skipped here.
-                // rowCounter is rewound so the following row takes over this grid row and no gap
-                // is left.
-                if (i == _linesPerPage && detail.IsEncounterStart) //if the first item in the next statement is a header it is the last item for the page, so it will be printed on its own page
+                // An encounter header that would fall on the last row of a page is moved to the
+                // next page; this page is padded and nextStart points at that header.
+                if (actualLines == _linesPerPage - 1 && detail.IsEncounterStart) //if the first item in the next statement is a header it is the last item for the page, so it will be printed on its own page
                 {
-                    rowCounter--;
-                    continue;
+                    nextStart = i;
+                    AddBlankLines(actualLines);
+                    return Body;
                 }
 
                 // Even grid rows are shaded when grid lines are on. draw is cleared after every

@@ -55,13 +55,13 @@ namespace GalraNo.Epm.Components.PrintDocuments
             for (int i = startPostion; i < endPos; i++)
             {
                 detailLine = budgetDetails[i];
-                // This compares the absolute index with 34, not the position on the page. An
-                // encounter-start row at index 34 is skipped, and lineCount is wound back so the
-                // shading pattern is unchanged.
-                if (i == _linesPerPage && detailLine.IsEncounterStart)
+                // An encounter-start row that would fall on the last row of a page is moved to
+                // the next page; this page is padded and nextStart points at that row.
+                if (CurrentPosOnPage == _linesPerPage - 1 && detailLine.IsEncounterStart)
                 {
-                    lineCount--;
-                    continue;
+                    nextStart = i;
+                    AddBlankLines(CurrentPosOnPage);
+                    return Body;
                 }
                 // Even-numbered rows are shaded only when the document shows grid lines. shadeLine
                 // is reset at the end of each row.

@@ -57,12 +57,13 @@ namespace GalraNo.Epm.Components.PrintDocuments.Templates
             {
 
                 detail = AccountDetails[row];
-                // An encounter start that falls on index 34 is skipped without being drawn. col is
-                // decremented first so the shading alternation stays unchanged for the next row.
-                if ((row == _linesPerPage) && (detail.IsEncounterStart == true))
+                // An encounter start that would fall on the last row of a page is moved to the next
+                // page; this page is padded and nextStart points at that row.
+                if ((linecount == _linesPerPage - 1) && (detail.IsEncounterStart == true))
                 {
-                    col--;
-                    continue;
+                    nextStart = row;
+                    AddBlankLines(linecount);
+                    return Body;
                 }
                 // Every second drawn row is shaded, and only when grid lines are on. shad is reset
                 // at the bottom of each pass.
