@@ -184,10 +184,11 @@ namespace A
             refPropertyReader2.SC();
             TextDecorationCollection textDecorations = IB(element);
 
-            // Each run sets size, family, weight, stretch and brush on the shared builder, so none
+            // Each run sets size, family, style, weight, stretch and brush on the shared builder, so none
             // of these carry over from the previous run.
             builder.R = fontSize;
             builder.M = fontFamily;
+            builder.N = fontStyle;
             builder.O = fontWeight;
             builder.P = fontStretch;
             builder.Q = brush;

@@ -200,6 +200,7 @@ namespace A
 
         public double R { get; set; }
         public FontFamily M { get; set; }
+        public FontStyle N { get; set; }
         public FontWeight O { get; set; }
         public FontStretch P { get; set; }
         public Brush Q { get; set; }
