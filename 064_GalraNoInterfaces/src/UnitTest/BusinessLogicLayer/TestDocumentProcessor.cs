@@ -78,7 +78,7 @@ namespace GalraNo.Interfaces.UnitTest.BusinessLogicLayer
                     documentImporter.DoProcess(iREM, db);
                     // The exception is expected to come from DoProcess, so this count and the
                     // assert below are reached only if the import does not throw.
-                    int count = (int)db.ExecuteScalar("SELECT COUNT(*) from patient_documents WHERE person_id=@personID", new SmartParam("@personID", personId));
+                    int count = Convert.ToInt32(db.ExecuteScalar("SELECT COUNT(*) from patient_documents WHERE person_id=@personID", new SmartParam("@personID", personId)));
                     Assert.AreEqual(2, count);
                 }
             }
@@ -406,7 +406,7 @@ namespace GalraNo.Interfaces.UnitTest.BusinessLogicLayer
             using (var db = agentInfo.CreateDBClient())
             {
                 documentImporter.DoProcess(iREM, db);
-                int count = (int)db.ExecuteScalar("SELECT COUNT(*) from patient_documents WHERE person_id=@personID", new SmartParam("@personID", personId));
+                int count = Convert.ToInt32(db.ExecuteScalar("SELECT COUNT(*) from patient_documents WHERE person_id=@personID", new SmartParam("@personID", personId)));
                 Assert.AreEqual(2, count);
             }
             
@@ -852,7 +852,7 @@ namespace GalraNo.Interfaces.UnitTest.BusinessLogicLayer
 
             using (var db = agentInfo.CreateDBClient())
             {
-                var sqlString = "select * from patient_encounter where person_id = @personId";
+                var sqlString = "select count(*) from patient_encounter where person_id = @personId";
                 Assert.AreEqual(1M, db.ExecuteScalar(sqlString, new SmartParam("@personId", personId)), "Patient Encounter Count Assertion Failed");
             }
 
