@@ -58,7 +58,7 @@ namespace GalraNo.RT.TransactionsObject
         }
 
         /// <summary>
-        /// Only the four string elements are written, each only when it is non-empty, in fixed
+        /// The four string elements and each industry code are written, each only when it is non-empty, in fixed
         /// order. Text is inserted without escaping.
         /// </summary>
         public override string XML
@@ -81,6 +81,16 @@ namespace GalraNo.RT.TransactionsObject
                 if (!string.IsNullOrEmpty(yesNoConditionOrResponseCode))
                 {
                     builder.AppendFormat("<{0}>{1}</{0}>", "YES_NO_CONDITION_OR_RESPONSE_CODE", yesNoConditionOrResponseCode);
+                }
+                if (industryCode != null)
+                {
+                    foreach (string code in industryCode)
+                    {
+                        if (!string.IsNullOrEmpty(code))
+                        {
+                            builder.AppendFormat("<{0}>{1}</{0}>", "INDUSTRY_CODE", code);
+                        }
+                    }
                 }
                 builder.Append("</HEALTH_CARE_SERVICES_REVIEW>");
                 return builder.ToString();
