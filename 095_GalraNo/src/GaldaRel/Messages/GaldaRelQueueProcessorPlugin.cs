@@ -104,6 +104,7 @@ namespace GalraNo.GaldaRel.Messages
 		private readonly static string XML_ATTR_CLASS_NAME = "classname";
 		private readonly static string XML_ATTR_CONFIG_CLASS_NAME = "configclassname";
 		private readonly static string XML_ATTR_CONFIG_UI_CLASS_NAME = "configuiclassname";
+		private readonly static string XML_ATTR_CONFIG_MIN_DB_VERSION = "configmindbversion";
 		private string _PluginName = String.Empty;
 		private string _Description = String.Empty;
 		private string _Category = String.Empty;
@@ -150,7 +151,7 @@ namespace GalraNo.GaldaRel.Messages
 			this._ConfigUIClassName = node.GetAttribute(XML_ATTR_CONFIG_UI_CLASS_NAME, String.Empty);
 			this.m_LastErrorMsg = String.Empty;
             this.m_Scope = QueueProcessorScope.Session;
-            this._ConfigMinDBVersion = node.GetAttribute(XML_ATTR_CONFIG_UI_CLASS_NAME, String.Empty);
+            this._ConfigMinDBVersion = node.GetAttribute(XML_ATTR_CONFIG_MIN_DB_VERSION, String.Empty);
 		}
 		/// <summary>
 		/// copy ctor
