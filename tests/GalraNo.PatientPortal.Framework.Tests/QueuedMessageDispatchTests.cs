@@ -97,6 +97,21 @@ namespace GalraNo.PatientPortal.Framework.Tests
             Assert.Single(left);
             Assert.Equal(1, left[0].ProcessAttempts);
         }
+
+        [Fact]
+        public void ClientVersionPicksTheProcessorOfTheHighestMinimumVersionAtOrBelowIt()
+        {
+            MessageHandlerDictionary handlers = new MessageHandlerDictionary();
+            handlers.LoadFromAssembly(Path.GetFileName(typeof(PingProcessor).Assembly.Location));
+            MessageHandler handler = handlers[GalraNo.NextMD.UtilityFunctions.ReplaceGuidChars(PingProcessor.TypeGuid).ToUpper() + VersionedPing.TypeCode];
+            iQueueProcessorConfig cfg = config;
+            foreach (Tuple<string, Type> pick in new[] { Tuple.Create("8.5", typeof(VersionedPing)), Tuple.Create("9.0", typeof(VersionedPing9)), Tuple.Create("10.2", typeof(VersionedPing10)) })
+            {
+                QueuedMessage msg = Ping("v");
+                msg.Site.ClientVersion = pick.Item1;
+                Assert.IsType(pick.Item2, handler.CreateObject(ref cfg, ref msg, false));
+            }
+        }
     }
 
     // The settings of the test processor: the local data source, the Messages queue, nothing read from the repository.
@@ -136,6 +151,34 @@ namespace GalraNo.PatientPortal.Framework.Tests
         public const string TypeGuid = "A008110D-5C45-4753-A286-0C88DAD7526A";
 
         public PingProcessor(ref iQueueProcessorConfig cfg, ref QueuedMessage msg, bool isPartOfBulkMessage)
+            : base(ref cfg, ref msg, isPartOfBulkMessage)
+        { }
+    }
+
+    // A message type with a processor for clients before 9.0, one from 9.0 and one from 10.0.
+    [MessageProcessorClass(VersionedPing.TypeCode, PingProcessor.TypeGuid, "Framework test versions", "A message the framework tests dispatch by client version", true, true, MessagePriority.Normal)]
+    [MessageProcessorClassVersion("", "GalraNo.PatientPortal.Framework.Tests.VersionedPing")]
+    [MessageProcessorClassVersion("9.0", "GalraNo.PatientPortal.Framework.Tests.VersionedPing9")]
+    [MessageProcessorClassVersion("10.0", "GalraNo.PatientPortal.Framework.Tests.VersionedPing10")]
+    public sealed class VersionedPing : QueuedMessageProcessorBase<PingContract, PingData>
+    {
+        public const string TypeCode = "FWTESTVERS";
+
+        public VersionedPing(ref iQueueProcessorConfig cfg, ref QueuedMessage msg, bool isPartOfBulkMessage)
+            : base(ref cfg, ref msg, isPartOfBulkMessage)
+        { }
+    }
+
+    public sealed class VersionedPing9 : QueuedMessageProcessorBase<PingContract, PingData>
+    {
+        public VersionedPing9(ref iQueueProcessorConfig cfg, ref QueuedMessage msg, bool isPartOfBulkMessage)
+            : base(ref cfg, ref msg, isPartOfBulkMessage)
+        { }
+    }
+
+    public sealed class VersionedPing10 : QueuedMessageProcessorBase<PingContract, PingData>
+    {
+        public VersionedPing10(ref iQueueProcessorConfig cfg, ref QueuedMessage msg, bool isPartOfBulkMessage)
             : base(ref cfg, ref msg, isPartOfBulkMessage)
         { }
     }

@@ -136,19 +136,35 @@ namespace GalraNo.NextMD.Messages
         }
 
         /// <summary>
-        /// MinVersion is compared as a plain string, not numerically, so "10.0" sorts before "9.0";
-        /// other objects compare as equal.
+        /// MinVersion is compared part by part, numerically where both parts are numbers, so "9.0"
+        /// sorts before "10.0"; other objects compare as equal.
         /// </summary>
         public int CompareTo(object obj)
         {
             if (obj is PluginAssemblyInfo)
             {
-                return m_MinVersion.CompareTo(((PluginAssemblyInfo)obj).MinVersion);
+                return CompareVersions(m_MinVersion, ((PluginAssemblyInfo)obj).MinVersion);
             }
             else
             {
                 return 0;
             }
+        }
+
+        private static int CompareVersions(String a, String b)
+        {
+            String[] x = a.Split('.');
+            String[] y = b.Split('.');
+            for (int i = 0; i < x.Length && i < y.Length; i++)
+            {
+                int m, n;
+                int c = (Int32.TryParse(x[i], out m) && Int32.TryParse(y[i], out n)) ? m.CompareTo(n) : String.CompareOrdinal(x[i], y[i]);
+                if (c != 0)
+                {
+                    return c;
+                }
+            }
+            return x.Length.CompareTo(y.Length);
         }
 
         /// <summary>
@@ -238,14 +254,14 @@ namespace GalraNo.NextMD.Messages
                     return base[0];
                 }
 
-                // Picks the first entry whose MinVersion is strictly below the client version;
+                // Picks the first entry whose MinVersion is at or below the client version;
                 // with none, the last entry. Example: entries "9.2", "9.0", "" and client "9.1"
-                // give "9.0", while client "9.0" gives "". An empty list makes k -1 and throws.
+                // give "9.0", and client "9.0" gives "9.0". An empty list makes k -1 and throws.
                 int k = -1;
                 foreach (PluginAssemblyInfo p in this)
                 {
                     k++;
-                    if (p.MinVersion.CompareTo(version) < 0)
+                    if (p.CompareTo(new PluginAssemblyInfo(version ?? String.Empty)) <= 0)
                     {
                         break;
                     }
