@@ -319,8 +319,8 @@ namespace GalraNo.NextMD.MessageHandlers
 								// Only a MedicationHistoryResponse replaces rxh and advances the
 								// hash. This keeps sHistoryFrom aligned one-for-one with sMessages
 								// when the pages are saved.
-								rxh = rxhrr.GetRxHistoryResponse(sNewResponseMessage);
 								sPreviousResponseMsgHashValue = rxh.MessageHash;
+								rxh = rxhrr.GetRxHistoryResponse(sNewResponseMessage);
 							}
 							else
 							{
@@ -335,6 +335,7 @@ namespace GalraNo.NextMD.MessageHandlers
 								// non-history reply ends paging, and the pages already gathered
 								// are still saved after the loop.
 								sPreviousResponseMsgHashValue = string.Empty;
+								sMessages.RemoveAt(sMessages.Count - 1);
 
 								Log(sErrorMessage);
 								break;
