@@ -114,6 +114,7 @@ namespace DORDEREX.Stress
 
 			m_StressConfig.HardwareSettings.LoadTreadmillCombo(TreadmillCombo);
 			m_StressConfig.HardwareSettings.LoadErgometerCombo(ErgometerCombo);
+			HardwareSettingsChanged = false;
 		}
 
 		private void LoadSerialPortCombo(ComboBox Cbox, int CurSetting)
@@ -487,9 +488,10 @@ namespace DORDEREX.Stress
 			HwSettings.UseUsbEcgModule = UsbRadio.Checked;
 			HwSettings.EcgPort = EcgSerialPortCombo.SelectedIndex;
 			
-			// A profile must be selected, because a null SelectedItem throws on ToString.
+			// With no profile selected, the stored current profile is kept.
 			StressProfile SelectedProfile = (StressProfile)ProfileCombo.SelectedItem;
-			m_StressConfig.CurrentProfile = SelectedProfile.ToString();
+			if (SelectedProfile != null)
+				m_StressConfig.CurrentProfile = SelectedProfile.ToString();
 
 		}
 
