@@ -74,9 +74,10 @@ namespace GalraNo.Ccow
                     dt[0]["ccow_user_id_suffix"] = new SmartValue(UserSuffix);
                     dt[0]["ccow_person_id_source"] = new SmartValue(PatientIdField.ToString());
                     dt[0]["ccow_interface_value"] = new SmartValue(CcowInterfaceValue.ToString());
-                    // CcowUserIdSource has no default, so this throws if it was never loaded or
-                    // set.
-                    dt[0]["ccow_user_id_source"] = new SmartValue(CcowUserIdSource.ToString());
+                    // CcowUserIdSource has no default, so the column is left as stored if it was
+                    // never loaded or set.
+                    if (CcowUserIdSource != null)
+                        dt[0]["ccow_user_id_source"] = new SmartValue(CcowUserIdSource.ToString());
                     dt.Update();
                 }
             }

@@ -108,6 +108,34 @@ namespace GalraNo.Ccow.Tests
         }
 
         [Fact]
+        public void OptionsAreSavedWhenTheUserIdSourceWasNeverSet()
+        {
+            using (DatabaseClient client = Open())
+                client.ExecuteNonQuery("UPDATE sys_info SET ccow_user_id_source = NULL");
+            CcowConfiguration options = new CcowConfiguration();
+            options.LoadOptionsFromDatabase();
+            string emrLabel = options.EmrLabel;
+            try
+            {
+                Assert.Null(options.CcowUserIdSource);
+                options.EmrLabel = "UNSET SOURCE EMR";
+                options.SaveOptionsToDatabase(1);
+
+                CcowConfiguration read = new CcowConfiguration();
+                read.LoadOptionsFromDatabase();
+                Assert.Equal("UNSET SOURCE EMR", read.EmrLabel);
+                Assert.Null(read.CcowUserIdSource);
+            }
+            finally
+            {
+                using (DatabaseClient client = Open())
+                    client.ExecuteNonQuery("UPDATE sys_info SET ccow_user_id_source = @source", new SmartParam("@source", "user.user_name"));
+                options.EmrLabel = emrLabel;
+                options.SaveOptionsToDatabase(1);
+            }
+        }
+
+        [Fact]
         public void JoinRefusesAMalformedPasscodeAndJoinsNothingWithCcowOff()
         {
             CcowHelper helper = new CcowHelper(enumCcowHelperProduct.EPM, new CcowConfiguration());
