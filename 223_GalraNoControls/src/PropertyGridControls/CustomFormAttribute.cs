@@ -34,7 +34,16 @@ namespace GalraNo.Controls.PropertyGridControls
                 throw new NotImplementedException(string.Format("Class {0} does not have a constructor with matching parameters.", frmType));
             }
 
-            m_form = (Form)info.Invoke(constructorParams);
+            object[] args = new object[constructorParams.Length];
+            for (int i = 0; i < args.Length; i++)
+            {
+                if (constructorParams[i].IsValueType)
+                {
+                    args[i] = Activator.CreateInstance(constructorParams[i]);
+                }
+            }
+
+            m_form = (Form)info.Invoke(args);
             if (m_form == null)
             {
                 throw new NotSupportedException(string.Format("Failed to create instance of type {0}", frmType));
