@@ -101,8 +101,8 @@ namespace ArtRendering
 
 		/// <summary>
 		/// Moves entries whose ids are listed, separated by semicolons, to the front in the order
-		/// given. Ids that fail to parse become -1. The search covers only the first min(ids,
-		/// items) positions, so ids not found there are left where they are.
+		/// given. Ids that fail to parse become -1. Only the first min(ids, items) positions are
+		/// filled, each from the entries at or after it.
 		/// </summary>
 		internal void ApplyOrder(String markIDList)
 		{
@@ -121,7 +121,7 @@ namespace ArtRendering
 			for(int i1 = 0 ; i1 < size ; i1++)
 			{
 				Object	obj = null;
-				for(int i2 = i1 ; i2 < size ; i2++)
+				for(int i2 = i1 ; i2 < items.Count ; i2++)
 				{
 					int		webImageIDInteger = -1;
 					try

@@ -54,7 +54,7 @@ namespace App.Annotations
         object found= null; int candidate;
         // The search starts at the current position, so entries already placed are never moved
         // again.
-        for (candidate= position; candidate < limit; candidate++)
+        for (candidate= position; candidate < this.items.Count; candidate++)
         {
           // Get the current index
           int id= -1;
