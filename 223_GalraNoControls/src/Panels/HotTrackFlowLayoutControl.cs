@@ -190,6 +190,31 @@ namespace GalraNo.Controls.Panels
             base.WndProc(ref m);
         }
 
+        protected override void OnControlAdded(ControlEventArgs e)
+        {
+            base.OnControlAdded(e);
+            e.Control.MouseLeave += this.Child_MouseLeave;
+        }
+
+        protected override void OnControlRemoved(ControlEventArgs e)
+        {
+            e.Control.MouseLeave -= this.Child_MouseLeave;
+            base.OnControlRemoved(e);
+        }
+
+        /// <summary>
+        /// The panel gets no leave of its own when the pointer leaves it from a child control.
+        /// </summary>
+        private void Child_MouseLeave(object sender, EventArgs e)
+        {
+            Point pt = PointToClient(Cursor.Position);
+            if (_bMouseEntered && ClientRectangle.Contains(pt) == false)
+            {
+                _bMouseEntered = false;
+                HotTrackExit();
+            }
+        }
+
 
         /// <summary>
         /// The control is prepared for a mouse hovering detection.

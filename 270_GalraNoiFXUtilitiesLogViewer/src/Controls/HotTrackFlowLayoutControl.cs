@@ -8,8 +8,8 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
 {
     /// <summary>
     /// FlowLayoutPanel that paints its own solid or gradient background and swaps in hot-track
-    /// colours while the mouse is over it. It has no border handling and no forwarding from child
-    /// controls.
+    /// colours while the mouse is over it. It has no border handling; child controls only report
+    /// when the mouse leaves them.
     /// </summary>
     public class HotTrackFlowLayoutControl : System.Windows.Forms.FlowLayoutPanel
     {
@@ -174,6 +174,29 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
                     break;
             }
             base.WndProc(ref m);
+        }
+
+        protected override void OnControlAdded(ControlEventArgs e)
+        {
+            base.OnControlAdded(e);
+            e.Control.MouseLeave += this.Child_MouseLeave;
+        }
+
+        protected override void OnControlRemoved(ControlEventArgs e)
+        {
+            e.Control.MouseLeave -= this.Child_MouseLeave;
+            base.OnControlRemoved(e);
+        }
+
+        private void Child_MouseLeave(object sender, EventArgs e)
+        {
+            Point p = this.PointToClient(System.Windows.Forms.Cursor.Position);
+
+            if (_bMouseEntered && !this.ClientRectangle.Contains(p))
+            {
+                _bMouseEntered = false;
+                HotTrackExit();
+            }
         }
 
         /// <summary>
