@@ -1,4 +1,4 @@
--- EPM components on the database (issue 35): the columns that their jobs read and write beyond the earlier files.
+-- EPM components on the database: the columns that their jobs read and write beyond the earlier files.
 -- 017 ActiveStations (Load, Save, Delete): the station's open patient, encounter, document and function; ids are
 -- kept as the EPM writes them (upper-case text).
 ALTER TABLE active_stations ADD COLUMN IF NOT EXISTS person_id citext;

@@ -1,4 +1,4 @@
--- EPM lookups on the database (issue 35): the zip code master that 152's zip code lookup (ProcessZip) and its
+-- EPM lookups on the database: the zip code master that 152's zip code lookup (ProcessZip) and its
 -- dialog read and write, with the county and country master lists (mstr_lists) that it names.
 CREATE TABLE IF NOT EXISTS zip_mstr (
     zip               varchar(9) PRIMARY KEY,

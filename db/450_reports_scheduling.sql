@@ -1,4 +1,4 @@
--- Reports (issue 37): the tables that the scheduling report definitions (219) read, in their plainest form.
+-- Reports: the tables that the scheduling report definitions (219) read, in their plainest form.
 
 -- Resource listing (219 modResourceList): resources and classifications as db/440 makes them, and:
 CREATE TABLE IF NOT EXISTS class_members (

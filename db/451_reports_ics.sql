@@ -1,4 +1,4 @@
--- Reports (issue 37): the document-imaging tables that the ICS report definitions (022) read, plainest form.
+-- Reports: the document-imaging tables that the ICS report definitions (022) read, plainest form.
 CREATE TABLE IF NOT EXISTS batch (
     batch_id uuid NOT NULL PRIMARY KEY,
     description varchar(255),

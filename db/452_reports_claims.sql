@@ -1,4 +1,4 @@
--- Reports (issue 37): the tables that the claim report definitions (029) read, in their plainest form.
+-- Reports: the tables that the claim report definitions (029) read, in their plainest form.
 
 -- Claim edit library (029 modClaimEdit): a library's claim edits (claim_edit_mstr) over the edits themselves
 -- (claim_edits), the libraries a practice uses (practice_libraries) and who made and changed each library.

@@ -1,4 +1,4 @@
--- Reports (issue 37): the practice preferences that the report listings (129) and the report designer (010) read.
+-- Reports: the practice preferences that the report listings (129) and the report designer (010) read.
 
 -- The practice-name header line (key 1984, practice_misc report_practice_title_show): the listings hand its value
 -- to the header's practice-name switch, a Boolean, so it is a flag (off unless set); db/411 makes it text.

@@ -1,4 +1,4 @@
--- Reports (issue 37): the tables that the general report definitions (082) read, in their plainest form.
+-- Reports: the tables that the general report definitions (082) read, in their plainest form.
 
 -- Patient status (082 modPatientStatus): a practice's patient statuses, their scheduling option (A none,
 -- B conflict, C prevent) and alert flag, and who made and changed each.

@@ -1,4 +1,4 @@
--- What the EPM session and the screens read on a new database (issue 42): columns and tables that the first
+-- What the EPM session and the screens read on a new database: columns and tables that the first
 -- commit's SQL names and no earlier file makes, and the rows that a new installation has.
 
 -- 267's enterprise cache (entry 15) selects these enterprise_prefs columns.

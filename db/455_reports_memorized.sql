@@ -1,4 +1,4 @@
--- Reports (issue 37): memorized reports, as the report designer (010) saves a report definition through 134's
+-- Reports: memorized reports, as the report designer (010) saves a report definition through 134's
 -- MMSaveReport and its save dialog (frmReportSave) reads the practice's report types; plainest form.
 CREATE TABLE IF NOT EXISTS report_type_mstr (
     practice_id varchar(4) NOT NULL,

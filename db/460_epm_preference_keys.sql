@@ -1,4 +1,4 @@
--- 267's preference caches (InitApp) and the keys of PreferenceKeyID that read them (issue 43): the columns
+-- 267's preference caches (InitApp) and the keys of PreferenceKeyID that read them: the columns
 -- that PreferenceKeyID's members read after each cache's first-commit columns, the transaction code list
 -- (tran_code_mstr, InitApp's entry 12) and the appointment tooltip columns (as_tooltip_prefs, entry 20).
 -- Flags char(1), ids and transaction codes varchar(36), counts of days or rows integer (0, none, unless set), the rest

@@ -1,4 +1,4 @@
--- Reports (issue 37, wave 3): the tables and columns that the scheduling classification and category listings
+-- Reports: the tables and columns that the scheduling classification and category listings
 -- (219 modClassList, modCategory) read, in their plainest form; resources, classifications and events as db/440
 -- makes them, class_members as db/450.
 ALTER TABLE classifications ADD COLUMN IF NOT EXISTS details varchar(255);

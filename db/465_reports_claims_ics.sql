@@ -1,4 +1,4 @@
--- Reports (issue 37, wave 3): the tables that one more claim report (029's submitter profiles listing) and one more
+-- Reports: the tables that one more claim report (029's submitter profiles listing) and one more
 -- document-imaging report (022's unfiled documents) read, in their plainest form.
 
 -- Submitter profiles listing (029 modSubProfile): a submitter library's profile (submitter_profile_mstr) over its library

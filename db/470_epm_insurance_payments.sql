@@ -1,4 +1,4 @@
--- EPM insurance maintenance, payers of an encounter, eligibility batches and payments (issue 44): the tables, columns
+-- EPM insurance maintenance, payers of an encounter, eligibility batches and payments: the tables, columns
 -- and procedures that 060's insurance save, 113's payer load, 100's batch eligibility, 178's card sale, 113's
 -- account payment batches, 036's transaction read and 200's card processors use, in their plainest form.
 

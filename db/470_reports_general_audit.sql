@@ -1,4 +1,4 @@
--- Reports (issue 37): what the general report definitions (082) read beyond db/454, in its plainest form.
+-- Reports: what the general report definitions (082) read beyond db/454, in its plainest form.
 
 -- Data maintenance audit log (082 modDataIntegAudit): the fixes the data maintenance made (up to three columns each,
 -- before and after), by practice and encounter, with the description of the error that each fixed.

@@ -1,4 +1,4 @@
--- Reports (issue 37): the tables that the file maintenance report definitions (043) read, in their plainest form.
+-- Reports: the tables that the file maintenance report definitions (043) read, in their plainest form.
 
 -- Place of service master (043 modPlaceOfServ): a place of service library's codes (code_tables 'place_serv'), with
 -- the paper and electronic override codes.

@@ -1,4 +1,4 @@
--- EPM system screens (235, issue 44), in their plainest form: the practice closing's check for unposted batches
+-- EPM system screens (235), in their plainest form: the practice closing's check for unposted batches
 -- (batches; 113's business model writes its rows), the sliding fee verification and the family information.
 
 -- A batch of the practice (batch_nbr, batch_date), posted once posted_date (yyyymmdd text, blank or null when

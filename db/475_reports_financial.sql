@@ -1,4 +1,4 @@
--- Reports (issue 37): what the financial report definitions (243) read besides the financial tables, in their
+-- Reports: what the financial report definitions (243) read besides the financial tables, in their
 -- plainest form.
 
 -- Line item/bucket charge balance (243 modChgBal): an invoice's number shows for charges whose source is an invoice.

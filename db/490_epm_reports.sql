@@ -1,4 +1,4 @@
--- Reports (issue 46): the tables and columns that the report statements read and the files before this one lack,
+-- Reports: the tables and columns that the report statements read and the files before this one lack,
 -- in their plainest form.
 
 -- 219's event listing (modEvent): an event's short name, duration, details and successor, its locations, its default

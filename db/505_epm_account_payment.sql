@@ -1,4 +1,4 @@
--- 113 business model, an account payment (001's CreateAccountPayment, issue 44): the charges of an account that the
+-- 113 business model, an account payment (001's CreateAccountPayment): the charges of an account that the
 -- payment is spread over, in their plainest form.
 
 -- This database's site (local_site_info, one row in an installation, as sys_info is): with it the database layer reads

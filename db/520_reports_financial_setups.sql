@@ -1,4 +1,4 @@
--- Reports (issue 51): what the payments, refunds and adjustments setups of 243 read besides the financial tables,
+-- Reports: what the payments, refunds and adjustments setups of 243 read besides the financial tables,
 -- in their plainest form.
 
 -- The practice's service item library labels its eight RVU columns (MITAREXFinancialRpts.GetSIMPracticeRVULabels);

@@ -1,4 +1,4 @@
--- Reports (issue 51): the reason code master in its plainest form, one row a reason code of a reason code library
+-- Reports: the reason code master in its plainest form, one row a reason code of a reason code library
 -- (library_mstr of type 'RC'), 'D' for a line item's reason code and 'T' for a transaction's, with its two subgroups
 -- (mstr_lists 'reason_code_subgrouping'). 243's reason codes by line item and by transaction name the reason codes
 -- that reason_code_links links to a line item or a transaction by it; 229's reason code tab and 144's search list it.

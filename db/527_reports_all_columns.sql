@@ -1,4 +1,4 @@
--- Reports (issue 51): columns that the given SQL of 243's financial reports reads once every column is ticked and
+-- Reports: columns that the given SQL of 243's financial reports reads once every column is ticked and
 -- that these tables lacked: the referring provider's county and country (the activity detail's referring provider
 -- step, provider_mstr pm), the invoice's final and last bill dates (the insurance aging's invoice line items,
 -- invoices inv) and the insured person of a patient's own policy number (the contractual analyses' and the

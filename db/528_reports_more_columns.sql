@@ -1,4 +1,4 @@
--- Reports (issue 51): tables, columns and a function that the given SQL of 243's insurance aging analyses, activity
+-- Reports: tables, columns and a function that the given SQL of 243's insurance aging analyses, activity
 -- detail and anesthesia contractual analysis reads with every column ticked and that db/ lacked.
 -- The invoice's pre-list indicator and date and its collection agency, which the insurance aging analyses' invoice
 -- line items (243 modInsAging, charges c joined to invoices inv, accounts ac, person per) read

@@ -1,4 +1,4 @@
--- Reports (issue 51): what 243's provider productivity by RVU reads besides the financial tables, in its plainest form.
+-- Reports: what 243's provider productivity by RVU reads besides the financial tables, in its plainest form.
 
 -- A service item holds its eight RVU values; the practice's service item library labels them
 -- (MITAREXFinancialRpts.GetSIMPracticeRVULabels).

@@ -1,4 +1,4 @@
--- Reports (issue 51): the anesthesia concurrency audit's log, in its plainest form: one row a charge the audit
+-- Reports: the anesthesia concurrency audit's log, in its plainest form: one row a charge the audit
 -- graded, with its result and the amounts it gave the charge. 243's anesthesia concurrency audit log lists it, and
 -- its anesthesia contractual analysis takes a logged charge's unit price and contract allowed amount from it.
 CREATE TABLE IF NOT EXISTS ac_audit_log (

@@ -1,4 +1,4 @@
--- Issue 52: the practice preferences screen (200 frmPracticePrefs) reads and writes the practice preference tables
+-- The practice preferences screen (200 frmPracticePrefs) reads and writes the practice preference tables
 -- that 267's caches select (411 and earlier make them). Beside those it needs the statements page's first user
 -- defined line (practice_defaults.def_stmt_info, which its statements load selects) and the medical necessity
 -- advisor messages of its general page (advisor_messages, group 8). The screen's reads and writes take each row's

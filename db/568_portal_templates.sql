@@ -1,4 +1,4 @@
--- Issue 54: the portal's online form templates as the message handlers (138: POLICYUPLD, TPL_MBR_UP, TMP_MBR_C,
+-- The portal's online form templates as the message handlers (138: POLICYUPLD, TPL_MBR_UP, TMP_MBR_C,
 -- POLICYASGN, TMP_ASGN_C) and 011's template screens save and read them: the template sets (nx_template_set, made
 -- by db/260 and db/301), their members (nx_template_set_member, db/301), a patient's answers to a member
 -- (nx_patient_template_data) and the sets assigned to patients (template_assignment, db/300 and db/330).

@@ -1,4 +1,4 @@
--- Issue 54 (follow-ups): a practice's message routing setup as the routing screens save it and SYNC_ROUT
+-- A practice's message routing setup as the routing screens save it and SYNC_ROUT
 -- carries it (MsgRoutingExport): the sub-categories of a message category, the online identities under them
 -- (nx_online_profile, db/260 and 330) and each identity's routing list with its members (EMR users and groups).
 

@@ -1,4 +1,4 @@
--- Issue 61: a portal system as the SYNC_SYS handler and the site's first login save it (GaldaRelSystem):
+-- A portal system as the SYNC_SYS handler and the site's first login save it (GaldaRelSystem):
 -- portal_system (db/261) gets the name and audit columns the portal's other tables carry; its readers read
 -- the id. Enterprises, practices with their portal links and patients' pharmacies go to tables that exist
 -- (enterprise, practice, brilelix_practices, pharmacy_definition).

@@ -1,4 +1,4 @@
--- Issue 64: 011's practice screen (PracticesDataModel) on a practice with no payment configuration builds one
+-- 011's practice screen (PracticesDataModel) on a practice with no payment configuration builds one
 -- for the payment provider whose id is the empty Guid, "no payment provider" (nx_payment_provider, db/301: the
 -- screen lists the providers by name, and this one, in use for nothing, has no settings of its own), and it loads
 -- and saves the practice's default responses (GalraNo.NextMD/PortalDefaultResponses.cs).

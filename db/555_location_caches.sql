@@ -1,4 +1,4 @@
--- Issue 53: 267's scheduling location caches (entries 17 and 25) select these location_mstr columns and keep the
+-- 267's scheduling location caches (entries 17 and 25) select these location_mstr columns and keep the
 -- locations whose location_schedulable_ind is 'Y'.
 ALTER TABLE location_mstr ADD COLUMN IF NOT EXISTS country_id uuid;
 ALTER TABLE location_mstr ADD COLUMN IF NOT EXISTS phone varchar(10);

@@ -1,5 +1,5 @@
--- Patients' requests and reads that the portal's message handlers (138) store through the base processor's save
--- (issue 54): enrolment requests (SELF_ENRL) with the name and e-mail address the patient gave, which the enrolment
+-- Patients' requests and reads that the portal's message handlers (138) store through the base processor's save:
+-- enrolment requests (SELF_ENRL) with the name and e-mail address the patient gave, which the enrolment
 -- result's denial e-mail reads back; reads of chart documents (DOC_HIST): the portal's document, the practice, who
 -- read it and when. Appointment requests (APT_REQ) and medication renewals (MED-RNW-RQ, with their medications)
 -- save into their tables of 135_portal_objects.sql and 330_patient_chart_items.sql.

@@ -1,4 +1,4 @@
--- Issue 51, item 2: the tasks report (082 modTasks, from 129's task listing): the task columns, approval levels and
+-- The tasks report (082 modTasks, from 129's task listing): the task columns, approval levels and
 -- task cross-reference tables its steps read, in their plainest form (ids as the other task tables hold them).
 ALTER TABLE task_mstr ADD COLUMN IF NOT EXISTS task_source_type varchar(2);
 ALTER TABLE task_mstr ADD COLUMN IF NOT EXISTS task_priority varchar(12);

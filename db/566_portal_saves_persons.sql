@@ -1,4 +1,4 @@
--- Further objects that the portal's message handlers (138) store through the base processor's save (issue 54):
+-- Further objects that the portal's message handlers (138) store through the base processor's save:
 -- persons' phone numbers (NGPHONE), the securables that grants name (NGSECURE, read by their dictionary), and
 -- when a portal account last tried to sign in (its save, LOCKACCT2 and ULCKACCT2, as the unlock handler sets it).
 -- E-mail addresses (NGEMAIL), accounts and practice texts (SYNC_WTXT) save into their tables of 135_portal_objects.sql.

@@ -1,4 +1,4 @@
--- EHR and e-prescribing tables that 009, 142, 007, 201 and 248 read and write (issue 47).
+-- EHR and e-prescribing tables that 009, 142, 007, 201 and 248 read and write.
 
 -- 009's banner: the cardiology and ophthalmology templates' alert lists of a patient (a cardiology alert counts while
 -- it has no stop date, yyyymmdd, or one after today).

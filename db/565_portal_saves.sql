@@ -1,4 +1,4 @@
--- What the portal's message handlers (138) store through the base processor's save (issue 54, first half):
+-- What the portal's message handlers (138) store through the base processor's save:
 -- patients' enrolment results (SLFENR_RES), password resets (RSETPWD2), statement payments (PAYMENT), the
 -- practices' payment provider settings (PRP_CFG, which 011's practice screen reads back), questionnaire states
 -- (SEND_IMH, IMH_CMPL, IMH_CMPLD) and the statements the portal receives (STATEMENT2).
