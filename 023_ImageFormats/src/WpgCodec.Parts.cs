@@ -94,19 +94,19 @@ namespace ImageFormats
 
     private partial class WpgHeader
     {
-      public FileHeaderRecord fl;
-      public BitmapRecord fn;
-      public ExtendedBitmapRecord fo;
-      public BitmapSizeRecord fm;
+      public FileHeaderRecord fileHeader;
+      public BitmapRecord bitmapRecord;
+      public ExtendedBitmapRecord extendedBitmapRecord;
+      public BitmapSizeRecord bitmapSize;
       // Width, height, depth and the resolution of the bitmap found.
-      public uint fp;
-      public uint b;
-      public byte fq;
-      public byte fr;
-      public byte e;
+      public uint width;
+      public uint height;
+      public byte depth;
+      public byte xResolution;
+      public byte yResolution;
       // Where the bitmap record starts, and which kind it is: 1 the bitmap record, 2 the extended one.
-      public uint fs;
-      public byte f;
+      public uint bitmapRecordStart;
+      public byte bitmapRecordKind;
 
       public struct FileHeaderRecord
       {

@@ -28,12 +28,12 @@ namespace ImageFormats
     {
       ImGearRasterPage igPage = (ImGearRasterPage) null;
       WpgCodec.WpgHeader wpgHeader = (WpgCodec.WpgHeader) formatHeader;
-      int[] channelDepths = new int[1] { (int) wpgHeader.fq };
-      igPage = new ImGearRasterPage((int) wpgHeader.fp, (int) wpgHeader.b, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), channelDepths, false);
+      int[] channelDepths = new int[1] { (int) wpgHeader.depth };
+      igPage = new ImGearRasterPage((int) wpgHeader.width, (int) wpgHeader.height, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), channelDepths, false);
       ImGearResolution igResolution = default(ImGearResolution);
       igResolution.Units = ImGearResolutionUnits.INCHES;
-      igResolution.XNumerator = wpgHeader.f == (byte) 1 ? (int) wpgHeader.fn.hres : (int) wpgHeader.fo.hres;
-      igResolution.YNumerator = wpgHeader.f == (byte) 1 ? (int) wpgHeader.fn.vres : (int) wpgHeader.fo.vres;
+      igResolution.XNumerator = wpgHeader.bitmapRecordKind == (byte) 1 ? (int) wpgHeader.bitmapRecord.hres : (int) wpgHeader.extendedBitmapRecord.hres;
+      igResolution.YNumerator = wpgHeader.bitmapRecordKind == (byte) 1 ? (int) wpgHeader.bitmapRecord.vres : (int) wpgHeader.extendedBitmapRecord.vres;
       igResolution.XDenominator = igResolution.YDenominator = 1;
       igPage.DIB.ImageResolution = (IImGearResolution) igResolution;
       igPage.Metadata.Child = (ImGearMetadataNode) ((FormatInfoBase) wpgHeader).Metadata;
@@ -95,8 +95,8 @@ namespace ImageFormats
 
     private int GetRowLength(WpgCodec.WpgHeader header)
     {
-      int rowLength = (int) (header.fp / (8 / header.fq));
-      if (header.fp % (8 / header.fq) > 0)
+      int rowLength = (int) (header.width / (8 / header.depth));
+      if (header.width % (8 / header.depth) > 0)
         ++rowLength;
       return rowLength;
     }
@@ -109,12 +109,12 @@ namespace ImageFormats
       int RunLength = 0;
       int[] p = PixelStorage.b(dib.Width);
       int row = 0;
-      while (row < header.b)
+      while (row < header.height)
       {
         decoder.DecodeRuns(stream, rowBuffer, 0, length, ref RunLength);
         if (RunLength > 0)
         {
-          while (row < header.b && RunLength > 0)
+          while (row < header.height && RunLength > 0)
           {
             --RunLength;
             dib.RowRuns[row] = PixelStorage.CompactRow(p);
@@ -139,14 +139,14 @@ namespace ImageFormats
       byte[] rowBuffer = new byte[length];
       int RunLength = 0;
       int row = 0;
-      while (row < header.b)
+      while (row < header.height)
       {
         decoder.DecodeRuns(stream, rowBuffer, 0, length, ref RunLength);
         if (RunLength > 0)
         {
           if (row == 0)
             ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Row repeat found before the first row.");
-          while (row < header.b && RunLength > 0)
+          while (row < header.height && RunLength > 0)
           {
             --RunLength;
             previousRow = dib.GetRaster(row - 1);
@@ -172,7 +172,7 @@ namespace ImageFormats
       ImGearArrayRef currentRow = dib.GetRaster(0);
       byte[] content = (byte[]) currentRow.Content;
       int row = 0;
-      while (row < header.b)
+      while (row < header.height)
       {
         currentRow = dib.GetRaster(row);
         decoder.DecodeRuns(stream, content, currentRow.Offset, length, ref RunLength);
@@ -180,7 +180,7 @@ namespace ImageFormats
         {
           if (row == 0)
             ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Row repeat found before the first row.");
-          while (row < header.b && RunLength > 0)
+          while (row < header.height && RunLength > 0)
           {
             --RunLength;
             ImGearArrayRef previousRow = dib.GetRaster(row - 1);
@@ -200,8 +200,8 @@ namespace ImageFormats
       FormatInfoBase UniHdr)
     {
       WpgCodec.WpgHeader header = (WpgCodec.WpgHeader) UniHdr;
-      stream.Seek((long) header.fs, IGSeekOrigin.BEGIN);
-      if (header.f == 1)
+      stream.Seek((long) header.bitmapRecordStart, IGSeekOrigin.BEGIN);
+      if (header.bitmapRecordKind == 1)
         header.ReadBitmapHeader(stream);
       else
         header.ReadExtendedHeader(stream);
@@ -221,44 +221,44 @@ namespace ImageFormats
 
     private partial class WpgHeader : FormatInfoBase
     {
-      public WpgHeader() => this.fl.fileid = new byte[4];
+      public WpgHeader() => this.fileHeader.fileid = new byte[4];
 
       public void ReadBitmapHeader(EndianStream g)
       {
-        this.fn.width = (ushort) g.ReadInt16();
-        this.fn.height = (ushort) g.ReadInt16();
-        this.fn.depth = (ushort) g.ReadInt16();
-        this.fn.hres = (ushort) g.ReadInt16();
-        this.fn.vres = (ushort) g.ReadInt16();
+        this.bitmapRecord.width = (ushort) g.ReadInt16();
+        this.bitmapRecord.height = (ushort) g.ReadInt16();
+        this.bitmapRecord.depth = (ushort) g.ReadInt16();
+        this.bitmapRecord.hres = (ushort) g.ReadInt16();
+        this.bitmapRecord.vres = (ushort) g.ReadInt16();
       }
 
       public void ReadExtendedHeader(EndianStream g)
       {
-        this.fo.angle = (ushort) g.ReadInt16();
-        this.fo.x1 = (ushort) g.ReadInt16();
-        this.fo.y2 = (ushort) g.ReadInt16();
-        this.fo.x2 = (ushort) g.ReadInt16();
-        this.fo.y1 = (ushort) g.ReadInt16();
-        this.fo.width = (ushort) g.ReadInt16();
-        this.fo.height = (ushort) g.ReadInt16();
-        this.fo.depth = (ushort) g.ReadInt16();
-        this.fo.hres = (ushort) g.ReadInt16();
-        this.fo.vres = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.angle = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.x1 = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.y2 = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.x2 = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.y1 = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.width = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.height = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.depth = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.hres = (ushort) g.ReadInt16();
+        this.extendedBitmapRecord.vres = (ushort) g.ReadInt16();
       }
 
       public void ReadFileRecords(EndianStream g)
       {
         g.ByteOrder = IGByteOrder.BIG_ENDIAN;
-        this.fl.fileid = g.ReadBytes(this.fl.fileid.Length);
-        this.fl.start = (uint) g.ReadInt32();
-        this.fl.product = g.ReadByte();
-        this.fl.filetype = g.ReadByte();
-        this.fl.major = g.ReadByte();
-        this.fl.minor = g.ReadByte();
-        this.fl.key = (ushort) g.ReadInt16();
-        this.fl.reserved = (ushort) g.ReadInt16();
+        this.fileHeader.fileid = g.ReadBytes(this.fileHeader.fileid.Length);
+        this.fileHeader.start = (uint) g.ReadInt32();
+        this.fileHeader.product = g.ReadByte();
+        this.fileHeader.filetype = g.ReadByte();
+        this.fileHeader.major = g.ReadByte();
+        this.fileHeader.minor = g.ReadByte();
+        this.fileHeader.key = (ushort) g.ReadInt16();
+        this.fileHeader.reserved = (ushort) g.ReadInt16();
         long position = g.Position;
-        this.f = (byte) 0;
+        this.bitmapRecordKind = (byte) 0;
         uint recordLength = 0;
         byte[] palette = new byte[1];
         bool hasPalette = false;
@@ -303,14 +303,14 @@ namespace ImageFormats
             switch (wpgRecord.type)
             {
               case 11:
-                this.fs = (uint) position;
-                this.f = (byte) 1;
+                this.bitmapRecordStart = (uint) position;
+                this.bitmapRecordKind = (byte) 1;
                 this.ReadBitmapHeader(g);
-                this.fp = (uint) this.fn.width;
-                this.b = (uint) this.fn.height;
-                this.fq = (byte) this.fn.depth;
-                this.fr = (byte) this.fn.hres;
-                this.e = (byte) this.fn.vres;
+                this.width = (uint) this.bitmapRecord.width;
+                this.height = (uint) this.bitmapRecord.height;
+                this.depth = (byte) this.bitmapRecord.depth;
+                this.xResolution = (byte) this.bitmapRecord.hres;
+                this.yResolution = (byte) this.bitmapRecord.vres;
                 break;
               case 14:
                 if (recordLength < 780U)
@@ -320,42 +320,42 @@ namespace ImageFormats
                 }
                 break;
               case 15:
-                this.fm.startdata = (ushort) g.ReadInt16();
-                this.fm.count = (ushort) g.ReadInt16();
-                this.fm.width = (ushort) g.ReadInt16();
-                this.fm.height = (ushort) g.ReadInt16();
+                this.bitmapSize.startdata = (ushort) g.ReadInt16();
+                this.bitmapSize.count = (ushort) g.ReadInt16();
+                this.bitmapSize.width = (ushort) g.ReadInt16();
+                this.bitmapSize.height = (ushort) g.ReadInt16();
                 break;
               case 20:
-                this.fs = (uint) position;
-                this.f = (byte) 2;
+                this.bitmapRecordStart = (uint) position;
+                this.bitmapRecordKind = (byte) 2;
                 this.ReadExtendedHeader(g);
-                this.fp = (uint) this.fo.width;
-                this.b = (uint) this.fo.height;
-                this.fq = (byte) this.fo.depth;
-                this.fr = (byte) this.fo.hres;
-                this.e = (byte) this.fo.vres;
+                this.width = (uint) this.extendedBitmapRecord.width;
+                this.height = (uint) this.extendedBitmapRecord.height;
+                this.depth = (byte) this.extendedBitmapRecord.depth;
+                this.xResolution = (byte) this.extendedBitmapRecord.hres;
+                this.yResolution = (byte) this.extendedBitmapRecord.vres;
                 break;
             }
           }
           else
             break;
-          if (this.f > (byte) 0)
+          if (this.bitmapRecordKind > (byte) 0)
           {
-            if ((int) this.fq < 24 && hasPalette)
+            if ((int) this.depth < 24 && hasPalette)
               break;
-            if ((int) this.fq == 24)
+            if ((int) this.depth == 24)
               break;
           }
           position += (long) recordLength;
           g.Seek(position, IGSeekOrigin.BEGIN);
         }
-        if (this.f == (byte) 0 || this.fq == (byte) 0 || this.fp == 0U || (int) this.b == 0)
+        if (this.bitmapRecordKind == (byte) 0 || this.depth == (byte) 0 || this.width == 0U || (int) this.height == 0)
         {
           ImGearException.ThrowError(ImGearErrorCodes.INVALID_HEADER_FOR_FORMAT, "Image type or depth or width or height is 0.");
         }
         else
         {
-          switch (this.fq)
+          switch (this.depth)
           {
             case 1:
               this.Palette = new ImGearRGBQuad[2];
@@ -370,7 +370,7 @@ namespace ImageFormats
             case 8:
               if (hasPalette)
               {
-                this.Palette = new ImGearRGBQuad[PaletteHelper.GetEntryCount((int) this.fq)];
+                this.Palette = new ImGearRGBQuad[PaletteHelper.GetEntryCount((int) this.depth)];
                 int entry = 0;
                 int offset;
                 for (offset = 4; entry < this.Palette.Length && palette.Length > offset + 2; ++offset)
