@@ -1,9 +1,8 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51 (1b): the financial report setups (243) of which the first commit held only the call and the name, each from
-' 129's listing through the filter screen (229) to the designer's rows (010), on rows of this class's practice,
-' narrowed by a date range and an item picked on a filter tab.
-Public Class Issue51NamedFinancialSetupsTests
+' Financial report setups (243), each from 129's listing through the filter screen (229) to the designer's rows (010),
+' on rows of this class's practice, narrowed by a date range and an item picked on a filter tab.
+Public Class ReportsNarrowedByPickedItemTests
     Implements IDisposable
 
     Private Const Practice As String = "9511"

@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51: filter tabs of the report filter screen (229) and their tables (134), from 129's listings to the designer's
+' Filter tabs of the report filter screen (229) and their tables (134), from 129's listings to the designer's
 ' rows (010), on rows of this class's practice: two unposted payments of Cora's of 03/10/2025 billed to Acme with reason
 ' code 45, one created by the session's user (Reporter, user id 9599) and one by Other (959901).
-Public Class Issue51FilterTabsTests
+Public Class FilterTabsTests
     Implements IDisposable
 
     Private Const Practice As String = "9599"

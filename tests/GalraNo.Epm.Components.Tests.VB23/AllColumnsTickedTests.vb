@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51, item 1a: the payments report, the transactions by encounter payer and the activity detail (243) from 129's
+' The payments report, the transactions by encounter payer and the activity detail (243) from 129's
 ' listings with every column of the filter screen ticked, the poverty columns among them, run to their rows.
-Public Class Issue51AllColumnsTests
+Public Class AllColumnsTickedTests
     Implements IDisposable
 
     Private Const Practice As String = "9575"

@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51: payments with reason codes by transaction (243 modRsnCodeByTran) from 129's listing through the filter
+' Payments with reason codes by transaction (243 modRsnCodeByTran) from 129's listing through the filter
 ' screen (229) to the designer's rows (010), on rows of this class's practice: three unposted payments of Cora's billed
 ' to Acme, of 03/10/2025 with reason code 45, of 03/12/2025 with reason code 2 and of 04/15/2025 with reason code 45.
-Public Class Issue51ReasonCodesByTransactionTests
+Public Class ReasonCodesByTransactionTests
     Implements IDisposable
 
     Private Const Practice As String = "9597"

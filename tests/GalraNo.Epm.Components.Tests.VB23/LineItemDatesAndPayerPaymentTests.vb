@@ -1,10 +1,10 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 60, items 4 and 5: the line item reports' dates and the anesthesia contractual analysis's payer payment (243),
+' The line item reports' dates and the anesthesia contractual analysis's payer payment (243),
 ' each from 129's listing through the filter screen (229) to the designer's rows (010), on rows of this class's practice:
 ' a charge of 03/05/2025, created that day, on an encounter of Cora's billed to Acme (its first payer, a payer of the
 ' practice), and Acme's payment of 60.00 on it, of batch 0001 of 03/10/2025, posted on 03/11/2025.
-Public Class Issue60LineItemTests
+Public Class LineItemDatesAndPayerPaymentTests
     Implements IDisposable
 
     Private Const Practice As String = "9664"
@@ -56,7 +56,7 @@ Public Class Issue60LineItemTests
         f.txtFilterEndDate(0S).CtlText = "03/31/2025"
     End Sub
 
-    ' Item 4: payments posted in March 2025: the payment's line item under its batch date.
+    ' Payments posted in March 2025: the payment's line item under its batch date.
     <Fact>
     Public Sub PaymentsShowTheBatchDate()
         Dim report = RunReport(AddressOf modReportListings.MMRptPayments, AddressOf March)
@@ -65,7 +65,7 @@ Public Class Issue60LineItemTests
         Assert.Equal("03/10/2025", row(report.Columns.IndexOf("Bt Dt")))
     End Sub
 
-    ' Item 5: the anesthesia contractual analysis, the charge created in March: Acme's payment on it, posted.
+    ' The anesthesia contractual analysis, the charge created in March: Acme's payment on it, posted.
     <Fact>
     Public Sub AnesthesiaContractualAnalysisShowsThePrimaryPayersPayment()
         Dim report = RunReport(AddressOf modReportListings.MMRptAnesContractualAnalysis, AddressOf March)

@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
 ' The collection list and the encounters listing (243) as the report listings (129) offer them, with the practice
-' preferences they read by 267's PreferenceKeyID (issue 43): the billing-collections captions (practice_ud), the
+' preferences they read by 267's PreferenceKeyID: the billing-collections captions (practice_ud), the
 ' follow-up filters' financial classes and the encounter's financial and eligibility information links.
-Public Class CollectionsIssue43Tests
+Public Class CollectionReportPreferencesTests
     Implements IDisposable
 
     Private Const Practice As String = "9465"

@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 65, item 1: refunds as the program posts them (113's transaction detail: the amount in trans_detail.adj_amt,
+' Refunds as the program posts them (113's transaction detail: the amount in trans_detail.adj_amt,
 ' paid_amt NULL), two of them on two charges, listed with their amounts by the refunds report and the reason codes by
 ' line item for refunds, each run from 129's listing through the filter screen (229) to the designer's rows (010).
-Public Class Issue65RefundAmountsTests
+Public Class RefundAmountsTests
     Implements IDisposable
 
     Private Const Practice As String = "9651"

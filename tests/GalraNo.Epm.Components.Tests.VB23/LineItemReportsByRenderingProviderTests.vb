@@ -1,10 +1,10 @@
 Imports GalraNo.Epm.MainApplication.Common
 Imports GalraNo.Epm.Shared
 
-' Issue 51, item 1a: the financial report setups (243) whose column half the first commit holds, run from 129's
-' listings through the filter screen (229) to the designer's rows (010), on rows of this class's practice: a payment's
-' line items narrowed by their post date range and by a rendering provider picked on its tab.
-Public Class Issue51FinancialSetupsTests
+' The line item reports (payments, refunds, adjustments) and the encounters listing (243), run from 129's listings
+' through the filter screen (229) to the designer's rows (010), on rows of this class's practice: a payment's line
+' items narrowed by their post date range and by a rendering provider picked on its tab.
+Public Class LineItemReportsByRenderingProviderTests
     Implements IDisposable
 
     Private Const Practice As String = "9551"

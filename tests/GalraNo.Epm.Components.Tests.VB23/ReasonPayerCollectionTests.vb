@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51, item 1a: the financial report setups (243) of reason codes by line item, transactions by encounter payer and
+' The financial report setups (243) of reason codes by line item, transactions by encounter payer and
 ' collection receivable, each from 129's listing through the filter screen (229) to the designer's rows (010), on rows
 ' of this class's practice, narrowed by a date range and an item picked on a filter tab.
-Public Class Issue51ReasonPayerCollectionTests
+Public Class ReasonPayerCollectionTests
     Implements IDisposable
 
     Private Const Practice As String = "9544"

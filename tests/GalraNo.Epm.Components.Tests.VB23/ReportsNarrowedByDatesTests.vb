@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51: the financial reports (243) that still stopped once every setup was written, each from 129's listing through
-' the filter screen (229) to the designer's rows (010), on rows of this class's practice, narrowed by dates: one
-' charge of Dr Gamma's of 03/05/2025, created that day, on an encounter of Cora's billed to Acme (her plan, its first payer).
-Public Class Issue51MoreReportsTests
+' Financial reports (243), each from 129's listing through the filter screen (229) to the designer's rows (010), on
+' rows of this class's practice, narrowed by dates: one charge of Dr Gamma's of 03/05/2025, created that day, on an
+' encounter of Cora's billed to Acme (her plan, its first payer).
+Public Class ReportsNarrowedByDatesTests
     Implements IDisposable
 
     Private Const Practice As String = "9586"

@@ -9,7 +9,7 @@ Imports GalraNo.Epm.Shared
 ' required filter, whose emptiness the filter screen refuses with its own message. The account summary's accounts
 ' narrowed by a column's own filter. The encounters listing reads the practice's Advisor patient-responsible flag as a
 ' Boolean.
-Public Class FinancialReportsIssue46bTests
+Public Class CollectionListAndAccountSummaryTests
     Implements IDisposable
 
     Private Const Practice As String = "9495"

@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51: the collection receivable from 129's listing with the filter screen's aging date left as it opens (the
+' The collection receivable from 129's listing with the filter screen's aging date left as it opens (the
 ' sorted drop-down list's default, Date of Service) runs to its rows, on rows of this class's practice.
-Public Class Issue51AgingDateDefaultTests
+Public Class AgingDateDefaultTests
     Implements IDisposable
 
     Private Const Practice As String = "9591"

@@ -1,10 +1,10 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 60, item 1: the encounters listing (243) from 129's listing, encounters of March 2025, narrowed by a location or
+' The encounters listing (243) from 129's listing, encounters of March 2025, narrowed by a location or
 ' a referring provider picked on its tab, whose id has letters and is held in lower case on the encounter (the pick
 ' reaches the filter in capitals, as SQL Server gives ids): Cora's encounter at North referred by Dr Ames, not Dan's at
 ' South referred by Dr Berg.
-Public Class Issue60EncounterLocationTests
+Public Class EncountersPickedLocationTests
     Implements IDisposable
 
     Private Const Practice As String = "9667"

@@ -1,10 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51 (1a): the monthly transaction summaries of 243 whose column half the first commit holds (the transaction
-' summary, by primary payer, and with transaction code by primary payer), each from 129's listing through the filter
-' screen (229) to the designer's rows (010), on rows of this class's practice, narrowed by a date range and an item
-' picked on a filter tab.
-Public Class Issue51MonthlySummaryTests
+' The monthly transaction summaries of 243 (the transaction summary, by primary payer, and with transaction code by
+' primary payer), each from 129's listing through the filter screen (229) to the designer's rows (010), on rows of
+' this class's practice, narrowed by a date range and an item picked on a filter tab.
+Public Class MonthlySummaryTests
     Implements IDisposable
 
     Private Const Practice As String = "9563"
