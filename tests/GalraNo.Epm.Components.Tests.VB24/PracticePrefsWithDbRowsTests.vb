@@ -1,11 +1,11 @@
 Imports System.Reflection
 
-' Issue 59 item 4: the practice preferences (200) of practices that have no preference rows but what db/591 gives them
-' (no part's files create a practice), opened and saved with PracticePrefsIssue52Tests' helpers (Open, Member).
-Public Class Issue59PracticePrefsTests
+' The practice preferences (200) of practices that have no preference rows but what db/591 gives them
+' (no part's files create a practice), opened and saved with PracticePrefsTests' helpers (Open, Member).
+Public Class PracticePrefsWithDbRowsTests
 
     Private Shared Function Helper(ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return GetType(PracticePrefsIssue52Tests).GetMethod(name, BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, args)
+        Return GetType(PracticePrefsTests).GetMethod(name, BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, args)
     End Function
 
     ' The job: on each of two practices, a check box of the general page checked and saved by OK is in practice_misc.

@@ -1,9 +1,9 @@
 Imports System.Reflection
 
-' Issue 52 follow-up: the practice preferences' prescription module page (31), loaded by step 34 and saved by
+' The practice preferences' prescription module page (31), loaded by step 34 and saved by
 ' step 33 to the practice_misc flags that the medication manager reads. The screen is opened and driven with
-' PracticePrefsIssue52Tests' own helpers (Open, ShowPage, Member), on the test's own practice.
-Public Class PracticePrefsIssue52cTests
+' PracticePrefsTests' own helpers (Open, ShowPage, Member), on the test's own practice.
+Public Class PracticePrefsPrescriptionPageTests
 
     Private Const UserId As Integer = 95941
     Private Const PracticeId As String = "9594"
@@ -12,7 +12,7 @@ Public Class PracticePrefsIssue52cTests
     Private Shared ReadOnly PrefTables As String() = {"practice_defaults", "practice_forms", "practice_ud", "practice_tasks", "practice_alerts", "practice_budget"}
 
     Private Shared Function Helper(ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return GetType(PracticePrefsIssue52Tests).GetMethod(name, BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, args)
+        Return GetType(PracticePrefsTests).GetMethod(name, BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, args)
     End Function
 
     ' The job: a flag of the page checked and saved by OK is in the practice's row and shown on reopen.

@@ -2,10 +2,10 @@ Imports System.Reflection
 Imports GalraNo.Epm.Components.App
 Imports GalraNo.Epm.Components.Preferences
 
-' The preference screens (200) with the keys of 267's PreferenceKeyID they read (issue 43), started as the EPM host
+' The preference screens (200) with the keys of 267's PreferenceKeyID they read, started as the EPM host
 ' starts them (MITAREXPreferences, then Go with a mode) behind the licence check: a preference a screen saves is read
 ' back through the database object's preference reads, and no screen shows a preference box.
-Public Class PreferencesIssue43Tests
+Public Class PreferenceKeyReadBackTests
 
     Private Const UserId As Integer = 94431
     Private Const PracticeId As String = "9443"

@@ -1,9 +1,9 @@
 Imports System.Reflection
 Imports GalraNo.Epm.Components.Preferences
 
-' Issue 53, item 1: the appointment preferences (200), started as the EPM host starts them, for a practice that has
+' The appointment preferences (200), started as the EPM host starts them, for a practice that has
 ' saved no appointment settings (no practice_as row).
-Public Class Issue53CachePrefsTests
+Public Class AppointmentPrefsWithoutSettingsTests
 
     Private Const UserId As Integer = 95391
     Private Const PracticeId As String = "9539"

@@ -3,7 +3,7 @@ Imports GalraNo.Epm.Components.Preferences
 
 ' The enterprise preferences' card processors (200 frmEnterprisePrefs, its grid over enterprise_prefs' cc_vendor
 ' columns), started as the EPM host starts the screen (MITAREXPreferences, enterprise mode) behind the licence check.
-Public Class PreferencesIssue44Tests
+Public Class CardProcessorPrefsTests
 
     Private Const UserId As Integer = 95553
     Private Const PracticeId As String = "9553"

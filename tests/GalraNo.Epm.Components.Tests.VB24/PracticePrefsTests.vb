@@ -1,10 +1,10 @@
 Imports System.Reflection
 Imports GalraNo.Epm.Components.Preferences
 
-' Issue 52: the practice preferences (200), opened as the menu opens them (MITAREXPreferences.Go in the practice
+' The practice preferences (200), opened as the menu opens them (MITAREXPreferences.Go in the practice
 ' mode) for a signed-on user of the test's own practice (EpmSession), read from and saved to the practice's
 ' preference rows.
-Public Class PracticePrefsIssue52Tests
+Public Class PracticePrefsTests
 
     Private Const UserId As Integer = 95931
     Private Const PracticeId As String = "9593"
