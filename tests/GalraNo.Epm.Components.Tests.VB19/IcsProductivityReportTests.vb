@@ -3,7 +3,7 @@ Imports GalraNo.Epm.Shared
 ' The document-imaging productivity (filed) report (022) from 129's listing through the filter screen (229) to the
 ' designer's rows (010): the indexed documents of the batches being filed, in the date ranges set, each with the
 ' station its batch was scanned at, narrowed by a column's own filter.
-Public Class IcsReportsIssue46Tests
+Public Class IcsProductivityReportTests
     Implements IDisposable
 
     Private Const Practice As String = "9477"
