@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51 (4): the remittance profile listing (029) from 129's listing through the filter screen (229) to the
+' The remittance profile listing (029) from 129's listing through the filter screen (229) to the
 ' designer's rows (010): the practice's remittance libraries narrowed by libraries picked on their tab and a column's
 ' own filter; and for a user whom no practice lets run the listing, its own message only.
-Public Class Issue51RemittanceProfileTests
+Public Class RemittanceProfileListingTests
     Implements IDisposable
 
     Private Const Practice As String = "9538"

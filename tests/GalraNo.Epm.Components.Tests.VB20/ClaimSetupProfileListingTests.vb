@@ -3,7 +3,7 @@ Imports GalraNo.Epm.Shared
 ' The claim setup profile listings (029) from 129's listings through the filter screen (229) to the designer's rows
 ' (010): the practice's remittance and eligibility profile libraries with their settings, a column's own filter
 ' narrowing them.
-Public Class ClaimProfilesIssue46Tests
+Public Class ClaimSetupProfileListingTests
     Implements IDisposable
 
     Private Const Practice As String = "9474"

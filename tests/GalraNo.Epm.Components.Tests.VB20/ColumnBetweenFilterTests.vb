@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51 (jobs narrowed by a date range): a date column's own "Between" filter on the filter screen's custom tab
-' (229), filled as a user does, narrows the report that the designer (010) shows to the rows in the range; here the
-' remittance profile listing (029), which has no date filter tab, by its libraries' create dates.
-Public Class Issue51BetweenFilterTests
+' A date column's own "Between" filter on the filter screen's custom tab (229), filled as a user does, narrows the
+' report that the designer (010) shows to the rows in the range; here the remittance profile listing (029), which has
+' no date filter tab, by its libraries' create dates.
+Public Class ColumnBetweenFilterTests
     Implements IDisposable
 
     Private Const Practice As String = "9539"

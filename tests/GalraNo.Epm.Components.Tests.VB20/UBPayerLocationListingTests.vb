@@ -2,7 +2,7 @@ Imports GalraNo.Epm.Shared
 
 ' The UB payer/location listing (029) from 129's listing through the filter screen (229) to the designer's rows (010):
 ' the practice location's UB settings for each payer with the provider linked to them, narrowed by a column's own filter.
-Public Class ClaimReportsIssue46bTests
+Public Class UBPayerLocationListingTests
     Implements IDisposable
 
     Private Const Practice As String = "9496"
