@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
 ' The appointment wait list (219) as the report listings (129) offer it, with the practice preferences it reads by
-' 267's PreferenceKeyID (issue 43): the labels of the appointment user-defined fields and the practice's several
+' 267's PreferenceKeyID: the labels of the appointment user-defined fields and the practice's several
 ' contact numbers a patient (practice_as).
-Public Class WaitListIssue43Tests
+Public Class WaitListPreferenceTests
     Implements IDisposable
 
     Private Const Practice As String = "9463"

@@ -4,7 +4,7 @@ Imports GalraNo.Epm.Shared
 ' entries of the begin date range set, of the resource picked on the Resources tab (144's search) and of a column's own
 ' filter, each in its columns: the patient's city, state and zip and day phone with its extension joined by the EPM
 ' database object (170), dates and times formatted.
-Public Class SchedReportsIssue46bTests
+Public Class WaitListFilterTests
     Implements IDisposable
 
     Private Const Practice As String = "9492"

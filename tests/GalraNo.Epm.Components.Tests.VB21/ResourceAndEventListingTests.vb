@@ -3,7 +3,7 @@ Imports GalraNo.Epm.Shared
 ' Scheduling listings (219) from 129's listings through the filter screen (229) to the designer's rows (010): the
 ' resource listing narrowed by a resource picked on its list tab through 144's search screen and a column's own
 ' filter; the event listing (its default resources) narrowed by a column's own filter.
-Public Class SchedReportsIssue46Tests
+Public Class ResourceAndEventListingTests
     Implements IDisposable
 
     Private Const Practice As String = "9471"
