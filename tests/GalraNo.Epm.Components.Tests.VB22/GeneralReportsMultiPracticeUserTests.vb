@@ -7,7 +7,7 @@ Imports GalraNo.Epm.Shared
 ' security groups are in four practices: the patient status listing lists the session practice's statuses; the
 ' downtime listing opens with its header; the provider filter table that the referral, authorization and downtime
 ' filters fill is made before the filter writes to it.
-Public Class GeneralReportsIssue46Tests
+Public Class GeneralReportsMultiPracticeUserTests
     Implements IDisposable
 
     Private Const Practice As String = "9466"
@@ -62,7 +62,7 @@ Public Class GeneralReportsIssue46Tests
         Assert.Equal({"Collections", "Deceased"}, report.Column("Description"))
     End Sub
 
-    ' Patient status with all the user's practices taken on the Practices tab (issue 45): the practice filter table
+    ' Patient status with all the user's practices taken on the Practices tab: the practice filter table
     ' holds four rows, which the designer joins into the statement that reads patient_status_mstr; the current
     ' practice's two statuses are listed.
     <Fact>

@@ -6,7 +6,7 @@ Imports GalraNo.Epm.Shared
 ' create date range, a rendering provider picked on its tab (144's report search) and a column's own filter; the bad
 ' address, address change and person employer listings with their city, state and zip and phones with extensions; the
 ' data maintenance report's billed encounters without an accepted, unpaid claim.
-Public Class GeneralReportsIssue46bTests
+Public Class GeneralReportsJoinedColumnsTests
     Implements IDisposable
 
     Private Const Practice As String = "9494"

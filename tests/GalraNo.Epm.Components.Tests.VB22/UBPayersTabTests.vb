@@ -2,7 +2,7 @@ Imports GalraNo.Epm.Shared
 
 ' The UB payer/location listing (029) from 129's listing through the filter screen (229), whose Payers tab opens the
 ' report search (144 over 216's search), to the designer's rows (010): the payers listed on the tab, one picked.
-Public Class UBPayersTabIssue46Tests
+Public Class UBPayersTabTests
     Implements IDisposable
 
     Private Const Practice As String = "9499"

@@ -2,7 +2,7 @@ Imports GalraNo.Epm.Shared
 
 ' The late fee report (082) from 129's listing to the designer's rows (010), over a statement run's late fee table: the
 ' encounter's billable date-time in its date-only column (format 27, mmFormatDateTimeDate) as mm/dd/ccyy.
-Public Class StatementLateFeeIssue46Tests
+Public Class StatementLateFeeTests
     Implements IDisposable
 
     Private Const Practice As String = "9498"

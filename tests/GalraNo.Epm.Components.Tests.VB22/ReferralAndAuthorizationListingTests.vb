@@ -3,7 +3,7 @@ Imports GalraNo.Epm.Shared
 ' General reports (082) from 129's listings through the filter screen (229) to the designer's rows (010): the referral
 ' listing narrowed by its effective date range, a payer picked on the Payers tab (144's report search) and a column's
 ' own filter; it lists referrals (referral_ind "Y") only.
-Public Class GeneralReportsIssue46cTests
+Public Class ReferralAndAuthorizationListingTests
     Implements IDisposable
 
     Private Const Practice As String = "9497"

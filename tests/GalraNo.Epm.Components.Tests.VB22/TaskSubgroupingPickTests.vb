@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 60, item 1: the tasks listing (082) narrowed by a task subgrouping picked on its tab, whose id has letters and
+' The tasks listing (082) narrowed by a task subgrouping picked on its tab, whose id has letters and
 ' is held in lower case on the tasks (the pick reaches the filter in capitals, as SQL Server gives ids).
-Public Class Issue60PickedIdsTests
+Public Class TaskSubgroupingPickTests
     Implements IDisposable
 
     Private Const Practice As String = "9662"

@@ -4,7 +4,7 @@ Imports GalraNo.Epm.Shared
 ' listing narrowed by its create date range and a column's own filter (its work table's uuid columns joined to the
 ' person and account ids), and the eligibility/referral listing narrowed by its create date range, a payer picked on
 ' its Payers tab and a column's own filter.
-Public Class AlertsEligReferralIssue46Tests
+Public Class AlertsAndEligReferralListingTests
     Implements IDisposable
 
     Private Const Practice As String = "9518"

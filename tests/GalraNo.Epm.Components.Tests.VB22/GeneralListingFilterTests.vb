@@ -1,11 +1,12 @@
 Imports GalraNo.Epm.MainApplication.Common
 Imports GalraNo.Epm.Shared
 
-' General reports (082) from 129's listings through the filter screen (229) to the designer's rows (010), issue 51:
-' the tasks listing as the menu calls it, narrowed by its due date range and a task type picked on its tab; the general statements listing narrowed by its statement date range and a rendering provider picked on its tab; the
-' person employers listing of a session whose association no person lookup has set yet; the significant events listing
+' General reports (082) from 129's listings through the filter screen (229) to the designer's rows (010): the tasks
+' listing as the menu calls it, narrowed by its due date range and a task type picked on its tab; the general
+' statements listing narrowed by its statement date range and a rendering provider picked on its tab; the person
+' employers listing of a session whose association no person lookup has set yet; the significant events listing
 ' narrowed by its create date range.
-Public Class Issue51GeneralReportsTests
+Public Class GeneralListingFilterTests
     Implements IDisposable
 
     Private Const Practice As String = "9451"

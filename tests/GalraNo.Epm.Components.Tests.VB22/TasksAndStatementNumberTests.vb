@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 60, items 1, 3 and 6: the tasks listing (082) narrowed by a task type picked on its tab (an id with letters,
+' The tasks listing (082) narrowed by a task type picked on its tab (an id with letters,
 ' held in lower case; the pick reaches the filter in capitals, as SQL Server gives ids); its tasks that have no
 ' recipient; the general statements' encounter number.
-Public Class Issue60GeneralReportsTests
+Public Class TasksAndStatementNumberTests
     Implements IDisposable
 
     Private Const Practice As String = "9460"

@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Shared
 
 ' The tasks report (082) as the report listings (129) offer it, with the practice preference it reads by 267's
-' PreferenceKeyID (issue 43): the medical record number format (MedMgrAcctCaption, practice_defaults.def_req_mr_nbr).
-Public Class TasksReportIssue43Tests
+' PreferenceKeyID: the medical record number format (MedMgrAcctCaption, practice_defaults.def_req_mr_nbr).
+Public Class TasksReportPreferenceTests
     Implements IDisposable
 
     Private Const Practice As String = "9464"

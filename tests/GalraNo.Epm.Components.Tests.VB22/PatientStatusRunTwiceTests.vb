@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Shared
 
-' Patient status (082) from 129's listing, run twice in one session (issue 51, item 5): each run gives the practice's
+' Patient status (082) from 129's listing, run twice in one session: each run gives the practice's
 ' statuses (the first run's designer, an MDI child, is let go of when it closes, so the second run opens its own).
-Public Class Issue51PatientStatusTests
+Public Class PatientStatusRunTwiceTests
     Implements IDisposable
 
     Private Const Practice As String = "9505"
