@@ -3,7 +3,7 @@ Imports GalraNo.Epm.Shared
 ' The practice listing (043) from 129's listing to the designer's rows (010): each of the practice's locations with the
 ' practice's address, its city, state and zip joined by the EPM database object (170) from their three columns, and its
 ' phone.
-Public Class FileMaintIssue46bTests
+Public Class PracticeListingTests
     Implements IDisposable
 
     Private Const Practice As String = "9497"

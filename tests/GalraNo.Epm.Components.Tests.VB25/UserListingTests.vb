@@ -2,7 +2,7 @@ Imports GalraNo.Epm.Shared
 
 ' The user listing (043) from 129's listing through the filter screen (229) to the designer's rows (010): a user's
 ' groups in the practice with the practice's name among its columns, narrowed by a column's own filter.
-Public Class FileMaintIssue46Tests
+Public Class UserListingTests
     Implements IDisposable
 
     Private Const Practice As String = "9475"

@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' Issue 51 (1b): the payer list (043) from 129's listing through the filter screen (229) to the designer's rows (010):
+' The payer list (043) from 129's listing through the filter screen (229) to the designer's rows (010):
 ' the payer master's payers with their number, address, country and county and contact, narrowed by a column's own
 ' filter (the listing hands the designer no filter fields).
-Public Class Issue51PayerListTests
+Public Class PayerListTests
     Implements IDisposable
 
     Private Const Practice As String = "9539"
