@@ -4,7 +4,7 @@ Imports X = DocumentFormat.OpenXml.Spreadsheet
 
 ' The designer (010) on the code table report (043) that 129's listing runs: the Excel export writes every cell of the
 ' report's last row (the filter line goes under the rows, the header's rows counted).
-Public Class ReportDesignerIssue46Tests
+Public Class ReportDesignerExportAndFormatTests
     Implements IDisposable
 
     Private Const Practice As String = "9476"
