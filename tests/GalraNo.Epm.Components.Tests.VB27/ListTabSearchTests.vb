@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Shared
 
-' A list tab of the filter screen (229) opens 144's search screen in the mode of its list (issue 46): an item picked
+' A list tab of the filter screen (229) opens 144's search screen in the mode of its list: an item picked
 ' there narrows the report's rows in the designer (010), from 129's listings. The UB payer/location listing by a
 ' financial class (a list mode) and the claim edit listing by a claim edit library (the library mode and its type).
-Public Class ListTabsIssue46Tests
+Public Class ListTabSearchTests
     Implements IDisposable
 
     Private Const Practice As String = "9516"

@@ -2,7 +2,7 @@ Imports GalraNo.Epm.Shared
 
 ' The report library's COM class (129 MITAREXShared) as a COM client reaches it, through its default interface
 ' INGEPMCShared: a report launched there runs its listing (modReportListings) to the report's rows.
-Public Class ReportListingsIssue46Tests
+Public Class ReportListingsComInterfaceTests
     Implements IDisposable
 
     Private Const Practice As String = "9473"
