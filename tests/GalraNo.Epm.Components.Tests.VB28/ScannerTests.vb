@@ -272,7 +272,7 @@ Public Class ScannerTests
     ' the file through the database object's binary write, which keeps the file in its image cache under the temp
     ' folder's upper-cased path (a Windows folder name): with a temp folder whose name is lower case (/tmp) the
     ' upper-cased path names no folder, so the write fails. The failure is shown, the person is not linked and False
-    ' is returned, the new ID staying in ImageID1. (ScannerIssue44Tests: the upper-case temp folder the EPM's start names.)
+    ' is returned, the new ID staying in ImageID1. (PatientPictureStoreTests: the upper-case temp folder the EPM's start names.)
     <Fact>
     Public Sub StoringANewPictureStopsAtTheImageCache()
         Dim previous As String = Environment.GetEnvironmentVariable("TMPDIR")

@@ -1,7 +1,7 @@
 ' An image read from the database (170's DBReadBinary, as the insurance card, person and eligibility screens read
 ' theirs) is put in the image cache under a name made of its id and its row_timestamp, SQL Server's rowversion:
 ' hexadecimal digits, new whenever the row changes, so a changed image gets a new cache file.
-Public Class ImageCacheIssue45Tests
+Public Class ImageCacheFileNameTests
 
     Private Const ImageId As String = "I45-IMAGE-1"
 

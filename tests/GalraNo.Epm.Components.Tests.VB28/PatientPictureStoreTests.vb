@@ -1,37 +1,37 @@
 Imports GalraNo.Epm.Components.Scanner
 
-' Issue 53, item 7: a patient picture that 025's picture store wrote (170's DBWriteBinary, compressed) is read back
-' as 094's person editor reads it (170's DBReadBinary with "Missing Image"): the file handed back holds the picture.
-Public Class Issue53PictureReadTests
+' The patient picture store (025) on the database behind the licence check. The database object keeps an
+' image it writes in its image cache, in the temp folder (kernel32's GetTempPath: TMPDIR) under a path it upper-cases
+' whole, as Windows folder names are; the EPM's start names a temp folder whose name is upper case (/TMP, made by
+' db/setup.sh), so the cached file is found.
+Public Class PatientPictureStoreTests
 
-    Private Const PersonId As String = "C5370000-0000-0000-0000-000000000001"
+    Private Const PersonId As String = "C4480000-0000-0000-0000-000000000001"
+    Private Const UpperCaseTemp As String = "/GALRANO/TEMP/"
 
+    ' A new picture of a patient is stored: a new image row holds the file (compressed) and the person is linked to it.
     <Fact>
-    Public Sub AStoredPictureIsReadBackAsItsFile()
+    Public Sub NewPatientPictureIsStoredAndLinked()
         Dim previous As String = Environment.GetEnvironmentVariable("TMPDIR")
-        Environment.SetEnvironmentVariable("TMPDIR", "/GALRANO/TEMP/")
-        Using s As New EpmSession(95307, "9537", "95307")
+        Environment.SetEnvironmentVariable("TMPDIR", UpperCaseTemp)
+        Using s As New EpmSession(94408, "9448", "94408")
             s.Exec("DELETE FROM person WHERE person_id = @p0", PersonId)
-            s.Exec("INSERT INTO person (person_id, enterprise_id, practice_id, person_nbr, last_name, first_name) VALUES (@p0, '95307', '9537', '953700000001', 'Reed', 'Ida')", PersonId)
+            s.Exec("INSERT INTO person (person_id, enterprise_id, practice_id, person_nbr, last_name, first_name) VALUES (@p0, '94408', '9448', '944800000001', 'Payne', 'Ann')", PersonId)
             Dim file = IO.Path.GetTempFileName()
             Dim oScanner As MITAREXScanner = Nothing
             Try
                 s.Open()
-                Using bmp As New Bitmap(5, 3)
-                    bmp.SetPixel(1, 1, Color.Red)
+                Using bmp As New Bitmap(4, 4)
                     bmp.Save(file, Drawing.Imaging.ImageFormat.Png)
                 End Using
-                Dim picture As Byte() = IO.File.ReadAllBytes(file)
                 Dim shown As New List(Of String)
-                Dim sFile As String = String.Empty
-                Dim iRet As Short = 0
+                Dim stored As Boolean = False
                 UiDriver.Run(Function()
                                  oScanner = New MITAREXScanner(s.Misc, s.Db)
                                  oScanner.ScanningMode = ScanningModes.ngModePatientPicture
                                  oScanner.ImageFile1 = file
                                  oScanner.PersonID = PersonId
-                                 oScanner.WriteImageToDB()
-                                 iRet = s.Db.DBReadBinary(oScanner.ImageID1, sFile, False, False, "Missing Image")
+                                 stored = oScanner.WriteImageToDB()
                                  Return True
                              End Function,
                              Sub(form)
@@ -40,8 +40,9 @@ Public Class Issue53PictureReadTests
                                  form.Close()
                              End Sub)
                 Assert.Empty(shown)
-                Assert.Equal(-1S, iRet)
-                Assert.Equal(picture, IO.File.ReadAllBytes(sFile))
+                Assert.True(stored)
+                Assert.Equal(oScanner.ImageID1.ToUpper(), CStr(s.Value("SELECT image_id FROM person WHERE person_id = @p0", PersonId)).ToUpper())
+                Assert.Equal("Y", s.Value("SELECT compressed_ind || CASE WHEN length(image_data) > 0 THEN '' ELSE ' no data' END FROM images WHERE image_id = @p0", oScanner.ImageID1))
             Finally
                 If oScanner IsNot Nothing Then s.Exec("DELETE FROM images WHERE image_id = @p0", oScanner.ImageID1)
                 s.Exec("DELETE FROM person WHERE person_id = @p0", PersonId)
