@@ -1,6 +1,6 @@
 Imports GalraNo.Shared.SysInfo
 
-Public Class SysInfoIssue45Tests
+Public Class SysInfoIPAddressTests
 
     ' The machine information that the report library and the images component create (New, which initialises it)
     ' gives this machine's IP version 4 address.
