@@ -1,10 +1,10 @@
 Imports GalraNo.Epm.Components.UI
 Imports GalraNo.Epm.Components.ZipCode
 
-' Issue 65 item 2: 152's zip code dialog with a country picked and no county (db/ gives no county list) stores the zip
+' 152's zip code dialog with a country picked and no county (db/ gives no county list) stores the zip
 ' code with no county: a zip code that zip_mstr does not hold is added, and a hidden one of another country, which the
 ' dialog opens for editing, is updated.
-Public Class Issue65ZipNoCountyTests
+Public Class ZipCodeNoCountyTests
     Implements IDisposable
 
     Private Shared ReadOnly Zips As String() = {"96501", "96502"}
@@ -17,7 +17,7 @@ Public Class Issue65ZipNoCountyTests
     End Sub
 
     Private Sub Clean()
-        Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("Issue65ZipNoCountyTests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+        Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("ZipCodeNoCountyTests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
             db.ExecuteNonQuery("DELETE FROM zip_mstr WHERE zip IN (@a, @b)", New GalraNo.Data.SmartParam("@a", Zips(0)), New GalraNo.Data.SmartParam("@b", Zips(1)))
         End Using
     End Sub

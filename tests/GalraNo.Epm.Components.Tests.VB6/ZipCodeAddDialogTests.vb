@@ -4,7 +4,7 @@ Imports GalraNo.Epm.Components.ZipCode
 ' 152's zip code lookup, on the session objects of the EPM start, for a zip code that zip_mstr does not hold: ProcessZip
 ' opens the "Add Zip Code Information" dialog, the user gives the city, state, county and country and presses OK, and
 ' the new code is stored and fills the address boxes.
-Public Class ZipCodeIssue45Tests
+Public Class ZipCodeAddDialogTests
     Implements IDisposable
 
     Private Const Zip As String = "91545"
@@ -28,7 +28,7 @@ Public Class ZipCodeIssue45Tests
     End Sub
 
     Private Sub Clean(Optional ByVal bRemoveOnly As Boolean = True)
-        Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("ZipCodeIssue45Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+        Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("ZipCodeAddDialogTests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
             db.ExecuteNonQuery("DELETE FROM zip_mstr WHERE zip = '" & Zip & "' OR city = 'Newtown T152'")
             db.ExecuteNonQuery("DELETE FROM code_tables WHERE description = 'State T152'")
             db.ExecuteNonQuery("DELETE FROM mstr_lists WHERE mstr_list_item_id = @p0::uuid", New GalraNo.Data.SmartParam("@p0", m_County))

@@ -1,10 +1,10 @@
 Imports GalraNo.Epm.Components.UI
 Imports GalraNo.Epm.Components.ZipCode
 
-' 152's zip code lookup for a zip code that zip_mstr does not hold (issue 53): the "Add Zip Code Information" dialog
+' 152's zip code lookup for a zip code that zip_mstr does not hold: the "Add Zip Code Information" dialog
 ' lists the US states and territories that a new installation holds (code_tables 'state'), and the zip code is stored
 ' with the state chosen; two zip codes of the test's own, in a state and in a territory.
-Public Class ZipCodeIssue53Tests
+Public Class ZipCodeStateListTests
     Implements IDisposable
 
     Private Shared ReadOnly Zips As String() = {"95301", "95302"}
@@ -27,7 +27,7 @@ Public Class ZipCodeIssue53Tests
     End Sub
 
     Private Sub Clean(Optional ByVal bRemoveOnly As Boolean = True)
-        Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("ZipCodeIssue53Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+        Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("ZipCodeStateListTests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
             db.ExecuteNonQuery("DELETE FROM zip_mstr WHERE zip IN ('" & Zips(0) & "', '" & Zips(1) & "')")
             db.ExecuteNonQuery("DELETE FROM mstr_lists WHERE mstr_list_item_id = @p0::uuid", New GalraNo.Data.SmartParam("@p0", m_County))
             If bRemoveOnly Then Return

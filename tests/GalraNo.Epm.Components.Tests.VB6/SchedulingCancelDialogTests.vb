@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Components.Scheduling.Misc
 
-' 137's cancel dialog (issue 44) on the local database behind the licence check: the appointment's day
+' 137's cancel dialog on the local database behind the licence check: the appointment's day
 ' (appointments.appt_date, yyyymmdd text as the EPM writes it) is shown as a date, and the patient's other coming
 ' appointment is listed with its day and time.
-Public Class SchedulingIssue44Tests
+Public Class SchedulingCancelDialogTests
 
     <Fact>
     Public Sub CancelDialogShowsTheAppointmentsDayAndTheOtherAppointmentsDay()

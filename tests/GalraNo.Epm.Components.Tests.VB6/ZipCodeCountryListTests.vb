@@ -1,9 +1,9 @@
 Imports GalraNo.Epm.Components.UI
 Imports GalraNo.Epm.Components.ZipCode
 
-' Issue 59 item 3: 152's "Add Zip Code Information" dialog for two zip codes that zip_mstr does not hold, with the
+' 152's "Add Zip Code Information" dialog for two zip codes that zip_mstr does not hold, with the
 ' country chosen from the country list that db/590 gives (master list 'country'). db/ gives no county: the test's own.
-Public Class Issue59ZipCountryTests
+Public Class ZipCodeCountryListTests
     Implements IDisposable
 
     Private Shared ReadOnly Zips As String() = {"95901", "95902"}
@@ -18,7 +18,7 @@ Public Class Issue59ZipCountryTests
     End Sub
 
     Private Sub Clean(Optional ByVal bRemoveOnly As Boolean = True)
-        Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("Issue59ZipCountryTests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+        Using db As New GalraNo.Data.DatabaseClient(New GalraNo.Core.InstanceMgr("ZipCodeCountryListTests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
             db.ExecuteNonQuery("DELETE FROM zip_mstr WHERE zip IN ('" & Zips(0) & "', '" & Zips(1) & "')")
             db.ExecuteNonQuery("DELETE FROM mstr_lists WHERE mstr_list_item_id = @p0::uuid", New GalraNo.Data.SmartParam("@p0", m_County))
             If bRemoveOnly Then Return
