@@ -1,11 +1,11 @@
 Imports GalraNo.Core
 Imports GalraNo.Data
 
-' The 277 import (227) as the claims screen starts it (issue 53): one claim_status row per level converted with
+' The 277 import (227) as the claims screen starts it: one claim_status row per level converted with
 ' statuses, carrying the payer's identification (its qualifier, definition and id, under PAYER_IDENTIFICATION) and the
 ' version of the transaction's ST03 (claim_version, under ST) that the converter (028) gives; a provider level with no
 ' status of its own is stored only with the levels below it.
-Public Class ClaimStatusIssue53Tests
+Public Class ClaimStatusPayerIdentificationTests
     Implements IDisposable
 
     Private Const TransactionId As String = "000092530"

@@ -4,7 +4,7 @@ Imports GalraNo.Data
 ' The 277 import (227) as the claims screen starts it, on the session objects of the EPM start: the file is split by
 ' its HL levels and each level that carries statuses is converted (028) and stored with the transaction's parties,
 ' the payer and the receiver of its top levels and the provider of its level 19.
-Public Class ClaimStatusIssue45Tests
+Public Class ClaimStatusPartiesTests
     Implements IDisposable
 
     Private Const TransactionId As String = "000092270"
