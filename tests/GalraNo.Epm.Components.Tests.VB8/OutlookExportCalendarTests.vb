@@ -1,10 +1,10 @@
 Imports GalraNo.Epm.Components.Outlook
 Imports OL = Microsoft.Office.Interop.Outlook
 
-' The Outlook export's appointments (230, issue 44) as its host opens it (MITAREXOutlook.Go), on the local database
+' The Outlook export's appointments (230) as its host opens it (MITAREXOutlook.Go), on the local database
 ' behind the licence check: Load Data copies the chosen resource's coming appointments (appointments.appt_date, the
 ' day as yyyymmdd text) into the user's Outlook calendar (stubs/Outlook).
-Public Class OutlookExportIssue44Tests
+Public Class OutlookExportCalendarTests
 
     Private Const PracticeId As String = "9446"
     Private Const ResourceId As String = "f4460000-0000-0000-0000-000000000001"

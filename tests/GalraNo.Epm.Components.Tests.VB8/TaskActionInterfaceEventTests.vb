@@ -2,7 +2,7 @@ Imports GalraNo.Epm.Components.Tasks.Action
 
 ' An interface's task (211 CheckInterfaceTaskByVal, which 173's wrapper calls) on a practice without a rule for the
 ' interface event: no task is raised, and the task's details are not written to one, so no error reaches the host.
-Public Class TaskActionIssue44Tests
+Public Class TaskActionInterfaceEventTests
 
     Private Const PracticeId As String = "9445"
 

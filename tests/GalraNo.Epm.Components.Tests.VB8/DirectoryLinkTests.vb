@@ -2,10 +2,10 @@ Imports System.IO
 Imports System.Net.NetworkInformation
 Imports GalraNo.Epm.Components.SystemForms
 
-' 235's directory link screens (issue 61 item 5) as their callers open them, searching the domain's directory (the
+' 235's directory link screens as their callers open them, searching the domain's directory (the
 ' directory stand-in's file, ActiveDirectory.txt in the Windows folder, written here with two accounts of the test's
 ' own) and saving the link on the user rows of the local database (EpmSession: a signed-on user of the test's practice).
-Public Class Issue61Ldap
+Public Class DirectoryLinkTests
 
     Private Const UserId As Integer = 96105
     Private Const PracticeId As String = "6105"

@@ -1,8 +1,8 @@
 Imports GalraNo.Epm.Components.SystemForms
 
-' The system screens of 235 (issue 44) through MITAREXSystemForms as their callers open them (DisplayForm, Go), on
+' The system screens of 235 through MITAREXSystemForms as their callers open them (DisplayForm, Go), on
 ' the local database behind the licence check (EpmSession): a signed-on user of the test's own practice.
-Public Class SystemFormsIssue44Tests
+Public Class SystemFormsAdministrationTests
 
     Private Const UserId As Integer = 94441
     Private Const PracticeId As String = "9441"

@@ -1,9 +1,9 @@
 Imports System.IO
 Imports GalraNo.Epm.Components.SystemForms
 
-' 235's directory bulk map (issue 65 item 3) with a practice user that has no directory account: its row is listed in
-' its own columns, and OK with it and a matched user ticked saves both. Uses Issue61Ldap's directory and helpers.
-Partial Public Class Issue61Ldap
+' 235's directory bulk map with a practice user that has no directory account: its row is listed in its own columns,
+' and OK with it and a matched user ticked saves both. Uses the directory and helpers of DirectoryLinkTests.vb.
+Partial Public Class DirectoryLinkTests
 
     ' The session's user (epm96105) has no account and an old mapping; ann61 has an account. Both ticked, OK saves
     ' ann61's account and the unmatched user's empty directory columns (its old mapping goes).
