@@ -4,7 +4,7 @@ Imports GalraNo.Epm.Components.Insurance.EligibilityReferral
 ' mode: the real-time server's database id and batch size come from rts_info, and the batch's submission is recorded
 ' in elig_ref_submit_xref. No real-time transaction server is reachable here, so the rules request fails and the
 ' submission records why.
-Public Class EligibilityIssue44Tests
+Public Class EligibilityBatchTests
 
     Private Shared Function Submission(ByVal s As EpmSession) As String
         Return s.Value("SELECT string_agg(submit_status || '|' || error_description || '|' || nbr_sent || '|' || nbr_erred, ';') FROM elig_ref_submit_xref WHERE practice_id = @p0", s.PracticeId)
