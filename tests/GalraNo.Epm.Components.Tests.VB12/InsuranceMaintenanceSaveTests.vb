@@ -2,7 +2,7 @@ Imports GalraNo.[Shared].Insurance
 
 ' Insurance maintenance (060) saving a patient's insurance, started as the person screens start it (ZENREROInsurance
 ' with the session objects of the EPM start): the save runs 060's person payer procedures (db/470).
-Public Class InsuranceIssue44Tests
+Public Class InsuranceMaintenanceSaveTests
 
     ' A control of the form by its member's name (the tab control keeps some controls out of the form's own list).
     Private Shared Function Member(ByVal form As Form, ByVal name As String) As Control

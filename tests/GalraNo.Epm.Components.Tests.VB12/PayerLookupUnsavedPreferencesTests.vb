@@ -1,8 +1,8 @@
 Imports GalraNo.[Shared].Insurance
 
-' Issue 53, item 1: the payer lookup (060) as the insurance screens open it, for a user who has saved no preferences
+' The payer lookup (060) as the insurance screens open it, for a user who has saved no preferences
 ' (no epm_user_pref row).
-Public Class Issue53CachePrefsTests
+Public Class PayerLookupUnsavedPreferencesTests
 
     ' The user's payer lookup limit (key 2014, payer_lookup_limit) that the user has not saved is no limit: the name
     ' typed finds the payer, with no error.
