@@ -2,9 +2,9 @@ Imports GalraNo.[Shared].PersonLookup
 Imports GalraNo.Epm.Components.App
 
 ' The person lookup (094) and the person editor it opens, as the encounter payer (139) hands the lookup the session's
-' objects, with the preferences they read by 267's PreferenceKeyID (issue 43): the user's people lookup limit and the
+' objects, with the preferences they read by 267's PreferenceKeyID: the user's people lookup limit and the
 ' practice's city search, on a patient of the test's own and a user holding every right.
-Public Class PersonLookupIssue43Tests
+Public Class PersonLookupPreferenceKeyTests
     Implements IDisposable
 
     Private Const PersonId As String = "00000000-0000-0000-0000-000000946201"

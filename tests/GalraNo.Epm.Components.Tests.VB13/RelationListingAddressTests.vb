@@ -3,8 +3,8 @@ Imports GalraNo.Epm.Components.App
 
 ' The person lookup (094) in its contact mode lists the patient's relations (frmPersonLookup's GetRelationships), whose
 ' address is the full address with country format (63: two lines, city, state, zip, country selected as six columns),
-' on a patient and a related person of the test's own and a user holding every right (issue 46).
-Public Class RelationListingIssue46Tests
+' on a patient and a related person of the test's own and a user holding every right.
+Public Class RelationListingAddressTests
     Implements IDisposable
 
     Private Const PatientId As String = "00000000-0000-0000-0000-000000963101"

@@ -1,8 +1,8 @@
 Imports GalraNo.[Shared].PersonLookup
 
-' Issue 53: the person lookup (094) as the encounter payer (139) hands it the session's objects, for a user who has
+' The person lookup (094) as the encounter payer (139) hands it the session's objects, for a user who has
 ' saved no preferences (no epm_user_pref row), on a patient of the test's own and a user holding every right.
-Public Class Issue53CachePrefsTests
+Public Class PersonLookupUnsavedPreferencesTests
     Implements IDisposable
 
     Private Const PersonId As String = "00000000-0000-0000-0000-000000953801"
@@ -49,7 +49,7 @@ Public Class Issue53CachePrefsTests
         Return shown
     End Function
 
-    ' Item 1: the user's row limit (people_lookup_limit) that the user has not saved is no limit, so the search lists
+    ' The user's row limit (people_lookup_limit) that the user has not saved is no limit, so the search lists
     ' the patient.
     <Fact>
     Public Sub AUserWhoSavedNoPreferencesFindsThePatient()
@@ -59,7 +59,7 @@ Public Class Issue53CachePrefsTests
         Assert.DoesNotContain(shown, Function(m) m.Contains("Invalid user preference") OrElse m.Contains("CheckCache error"))
     End Sub
 
-    ' Item 5: the search reads the practice's last-four SSN display by the key "1,2,0,54" (12054), the practice misc
+    ' The search reads the practice's last-four SSN display by the key "1,2,0,54" (12054), the practice misc
     ' cache's column 54 (disp_l4ssn_on_pl_ind), with no preference box.
     <Fact>
     Public Sub TheSearchReadsThePracticesLastFourSsnDisplayWithoutABox()

@@ -1,10 +1,10 @@
 Imports GalraNo.[Shared].PersonLookup
 Imports GalraNo.Epm.Components.App
 
-' The person lookup (094) in its contact mode (issue 53): opening it for a patient lists the patient's relations, the
+' The person lookup (094) in its contact mode: opening it for a patient lists the patient's relations, the
 ' site ID box that the relations check empties raising no change of its text (as on Windows), so no search runs into
 ' a stack overflow; on a patient and two related persons of the test's own.
-Public Class PersonLookupIssue53Tests
+Public Class PersonLookupContactModeTests
     Implements IDisposable
 
     Private Const PatientId As String = "00000000-0000-0000-0000-000000953101"
