@@ -1,8 +1,8 @@
 Imports GalraNo.[Shared].EncounterPayer
 
-' The encounter payer (139) with the practice preferences it reads by 267's PreferenceKeyID (issue 43), started as the
+' The encounter payer (139) with the practice preferences it reads by 267's PreferenceKeyID, started as the
 ' EPM screens start it (ZENREROEncounterPayer with the session's objects) on the SQL Server stand-in.
-Public Class EncounterPayerIssue43Tests
+Public Class EncounterPayerPracticePreferenceTests
 
     ' The patient's insurance chosen for a new encounter is saved as its payer with the practice's default
     ' assignment of benefits (its ARProcessPref_AlwaysDefaultToProviderPlanId setting, practice_defaults), and the

@@ -2,7 +2,7 @@ Imports GalraNo.[Shared].EncounterPayer
 
 ' The encounter payer (139) on an encounter with charges: a change of the primary payer re-prorates the encounter
 ' through 113's managed care, which loads the encounter's payers (MITAREXPayers.Load).
-Public Class EncounterPayerIssue44Tests
+Public Class EncounterPayerProrateTests
 
     ' The patient's insurance chosen as the primary payer of an encounter that has a charge, as the EPM screens open
     ' the payer screen: OK saves the encounter's payer and re-prorates the encounter, whose payers load (with their

@@ -1,8 +1,8 @@
 Imports GalraNo.[Shared].EncounterPayer
 
-' The encounter payer (139), issue 59: the self-pay offer for one other encounter (113's MITAREXEncounters.Load with
+' The encounter payer (139): the self-pay offer for one other encounter (113's MITAREXEncounters.Load with
 ' one quoted id) and a second insurance added to the encounter (the relations list's item data, 003).
-Public Class Issue59Encounters
+Public Class EncounterPayerOfferAndSecondInsuranceTests
 
     ' The charges screen's payer screen on a self-pay encounter of a patient with one more self-pay billable encounter:
     ' OK offers that one encounter, and it gets the insurance too.

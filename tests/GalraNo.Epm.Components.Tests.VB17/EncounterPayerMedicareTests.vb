@@ -2,7 +2,7 @@ Imports GalraNo.[Shared].EncounterPayer
 
 ' The encounter payer (139) of a patient of 65 or more: on OK the screen looks for a Medicare payer among the encounter's
 ' payers (SQLMedicare, by 154's code for the Medicare claim type) and alerts when there is none, then saves the payers.
-Public Class EncounterPayerIssue44bTests
+Public Class EncounterPayerMedicareTests
 
     ' A Medicare payer chosen as the primary payer of a patient born in 1950: OK finds it Medicare's (no error out of
     ' SQLMedicare, no alert) and saves the encounter's payer.

@@ -1,9 +1,9 @@
 Imports GalraNo.[Shared].EncounterPayer
 
-' The encounter payer (139), OK (issue 53): after the payers are saved the OK path runs to its end, the COB order
+' The encounter payer (139), OK: after the payers are saved the OK path runs to its end, the COB order
 ' of the encounter's payers being compared with the order the screen opened with, and a change kept as the
 ' encounter's significant event.
-Public Class EncounterPayerIssue53Tests
+Public Class EncounterPayerCobOrderTests
 
     ' The charges screen's payer screen on a self-pay encounter of a patient who has two more self-pay billable
     ' encounters: the insurance moved to the encounter is saved, OK offers it for the other two, which get it too,
