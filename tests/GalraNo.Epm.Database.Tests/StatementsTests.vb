@@ -9,7 +9,7 @@ Imports GalraNo.Interfaces.RosettaMgr
 Imports GalraNo.NextMD.Data
 Imports GalraNo.Shared.Letters
 
-' The suite's given T-SQL (issue 34), each statement run by its part's own code on the process's database, which is
+' The suite's given T-SQL, each statement run by its part's own code on the process's database, which is
 ' the EPM database (DSN NGProd) on the SQL Server stand-in. 009's alert tables are not in the local database: its two
 ' statements are run as written on tables that the test makes for its own session.
 Public Class StatementsTests

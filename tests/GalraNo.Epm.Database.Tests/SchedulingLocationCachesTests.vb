@@ -2,8 +2,8 @@ Imports GalraNo.Epm.Components.App
 Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Epm.Components.Odbc
 
-' Issue 53: 267's caches read through 170 with the session objects of the EPM start.
-Public Class Issue53CachesTests
+' 267's caches read through 170 with the session objects of the EPM start.
+Public Class SchedulingLocationCachesTests
     Implements IDisposable
 
     Private Const UserId As Integer = 95331
@@ -26,7 +26,7 @@ Public Class Issue53CachesTests
         m_Session.Dispose()
     End Sub
 
-    ' Item 2: the scheduling location caches (17 and 25) join the user's location preferences on the user's number,
+    ' The scheduling location caches (17 and 25) join the user's location preferences on the user's number,
     ' which their given SQL runs into the next keyword (user_id = 95331AND): SQL Server reads them apart, and so the
     ' stand-in, so the practice's schedulable location is listed, the preferred one for the user who ranked it.
     <Fact>

@@ -2,10 +2,10 @@ Imports GalraNo.Epm.Components.App
 Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Epm.Components.Odbc
 
-' The preference keys of 267's PreferenceKeyID that issue 43 numbered (each its cache's base plus its column's place in
+' The numbered preference keys of 267's PreferenceKeyID (each its cache's base plus its column's place in
 ' that cache's column list, InitApp), read through 170's GetPracticePref, GetUserPref and GetASPref with the session
 ' objects of the EPM start, and the user caches read for the user that the login signs in after the database opened.
-Public Class PreferenceKeysIssue43Tests
+Public Class NumberedPreferenceKeysTests
     Implements IDisposable
 
     Private Const UserId As Integer = 94331
