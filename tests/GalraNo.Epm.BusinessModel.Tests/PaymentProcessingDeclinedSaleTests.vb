@@ -1,12 +1,12 @@
 Imports GalraNo.Epm.Components.BusinessModel
 Imports GalraNo.Epm.Components.PaymentProcessing
 
-' A card sale from the payment screen (178 PaymentProcessing, behind the host's business model, issues 43 and 44) of a
+' A card sale from the payment screen (178 PaymentProcessing, behind the host's business model) of a
 ' payment as a payment is made for it: a patient's payment on an account in a batch of the day, with the practice's
 ' payment code, its amount unapplied, the guarantor's address. The practice takes Visa cards (with a default code for
 ' them) through its card vendor (Transfirst); the vendor's plug-in, which the vendor loader finds by TransFirst.xml in
 ' the installation's local directory, is the card processors' stand-in (stubs/CardProcessor): it declines every sale.
-Public Class PaymentProcessingIssue44bTests
+Public Class PaymentProcessingDeclinedSaleTests
 
     Private Class Sale
         Public Messages As List(Of String)

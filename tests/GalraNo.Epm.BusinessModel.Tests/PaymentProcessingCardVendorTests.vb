@@ -2,11 +2,11 @@ Imports GalraNo.Epm.Components.BusinessModel
 Imports GalraNo.Epm.Components.PaymentProcessing
 
 ' A card payment on the payment screen (178) with the card-payment keys of 267's PreferenceKeyID and
-' EnterprisePreferenceKeyID (issue 43), the screen made on the session's objects behind the host's business model and
+' EnterprisePreferenceKeyID, the screen made on the session's objects behind the host's business model and
 ' handed the payment transaction: the practice takes cards through its card vendor (cc_process_ind, cc_vendor_id 2:
 ' the enterprise's vendor 2, Transfirst, with its name and sign-in) and debit sales of its payments (et_debit_ind with
 ' its merchant id and key).
-Public Class PaymentProcessingIssue43Tests
+Public Class PaymentProcessingCardVendorTests
 
     ' The card method is offered for a 25.50 payment, and a card entered and processed goes out with the practice's
     ' vendor (Transfirst, named as the enterprise names it) and its merchant id and key (which of the two the loader

@@ -3,7 +3,7 @@ Imports GalraNo.Epm.Components.PaymentProcessing
 ' A card sale posted as 178's payment screen and 113's business model post it (MITAREXProcessEtran.WebSvcPost with the
 ' payment's electronic transaction), with the session objects of the EPM start. Before it goes to a processor the sale
 ' looks for a sale already stamped for the same payment (etransactions.create_timestamp).
-Public Class PaymentProcessingIssue44Tests
+Public Class PaymentProcessingDuplicateSaleTests
 
     Private Shared Function CardSale(ByVal s As EpmSession, ByVal payment As String) As NGEPMCETransaction
         Dim etran As New NGEPMCETransaction(s.Misc, s.ODBC, s.SigEvents)
