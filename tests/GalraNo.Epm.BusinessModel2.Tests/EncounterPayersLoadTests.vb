@@ -1,7 +1,7 @@
 Imports GalraNo.Epm.Components.BusinessModel
 
 ' An encounter's payers as 113's prorate loads them (MITAREXPayers.Load), with the session objects of the EPM start.
-Public Class PayersIssue44Tests
+Public Class EncounterPayersLoadTests
 
     ' The encounter's payer is read with its COB order, claim type, policy, insured's name and its practice's
     ' bill-with-primary setting (the insured's first and last name are one column of the load).
