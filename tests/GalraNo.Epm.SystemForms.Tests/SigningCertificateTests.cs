@@ -11,15 +11,15 @@ namespace GalraNo.Epm.SystemForms.Tests
 {
     // 007 ePCSCertificate: a user's signing certificate (a PKCS#12 file and its password, as the ePCS setup form 235
     // stores it) is kept encrypted in epcs_signing_certificate and read back as the certificate the user signs with.
-    public class SigningCertificateIssue47Tests : IDisposable
+    public class SigningCertificateTests : IDisposable
     {
         private const int User = 97147, Admin = 97146;
 
         private static readonly VipTokenService.VipTokenServer s_Vip = VipService.Start(new System.Collections.Generic.Dictionary<string, string>());
 
-        private readonly string m_Folder = Path.Combine(Path.GetTempPath(), "SigningCertificateIssue47Tests." + Guid.NewGuid().ToString("N"));
+        private readonly string m_Folder = Path.Combine(Path.GetTempPath(), "SigningCertificateTests." + Guid.NewGuid().ToString("N"));
 
-        public SigningCertificateIssue47Tests()
+        public SigningCertificateTests()
         {
             Assert.NotNull(s_Vip);
             Directory.CreateDirectory(m_Folder);
