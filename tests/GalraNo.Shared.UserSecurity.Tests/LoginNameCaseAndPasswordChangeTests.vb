@@ -9,7 +9,7 @@ Imports Codes = GalraNo.Shared.UserSecurity.ZENREROUserAccessToken.USER_VALIDATI
 ''' (198 MITAREXSecurity.ChangePassword over the 110 token), which checks the old password through
 ''' the licence check.
 ''' </summary>
-Public Class SignOnIssue45Tests
+Public Class LoginNameCaseAndPasswordChangeTests
     Implements IDisposable
 
     Private Const UserId As Integer = 91045

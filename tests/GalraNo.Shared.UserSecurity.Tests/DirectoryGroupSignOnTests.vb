@@ -3,14 +3,14 @@ Imports GalraNo.Shared.Licensing.License
 Imports GalraNo.Shared.UserSecurity
 
 ''' <summary>
-''' Issue 55, the directory's group check of the login screen (110): Windows Integrated sign-on is offered
+''' The directory's group check of the login screen (110): Windows Integrated sign-on is offered
 ''' only on a workstation that the domain's directory holds in the group that preference 1722 names. The
 ''' directory is the stand-in's file, ActiveDirectory.txt in the Windows folder (WINDIR), written here for
 ''' this machine's own domain and name, as the screen looks them up; the Windows user is mapped to a user
 ''' of the test's own who may sign on that way (preference 1721). The same screen's Active Directory sign-on
 ''' asks the directory for the user's password.
 ''' </summary>
-Public Class Issue55DirectoryGroupTests
+Public Class DirectoryGroupSignOnTests
     Implements IDisposable
 
     Private Const UserId As Integer = 91055

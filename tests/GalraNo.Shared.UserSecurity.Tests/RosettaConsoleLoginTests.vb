@@ -6,7 +6,7 @@ Imports GalraNo.Shared.UserSecurity
 ''' RosettaMgr.Exe.Config names, the EPM database (NGProd, on the SQL Server stand-in), where 110 opens the EPM
 ''' database object (170) to log the attempt.
 ''' </summary>
-Public Class RosettaConsoleLoginIssue45Tests
+Public Class RosettaConsoleLoginTests
     Private Const UserId As Integer = 91045
     Private Const Login As String = "console.tester"
     Private Const Password As String = "Console#Pass45"
