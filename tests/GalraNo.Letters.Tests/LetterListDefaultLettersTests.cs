@@ -11,7 +11,7 @@ namespace GalraNo.Letters.Tests
     /// The letter list (LettersList binds LetterRepository.GetAll) after letters are made as the letter setup makes them
     /// (a letter type's default letter, saved as it is): each is listed, read back with its table of merge field aliases.
     /// </summary>
-    public class Issue55LetterListTests
+    public class LetterListDefaultLettersTests
     {
         private static MITAREXMisc Practice(DatabaseClient db)
         {

@@ -11,7 +11,7 @@ namespace GalraNo.Letters.Tests
     /// The letter list (LettersList binds LetterRepository.GetAll): the practice's letters, read from forms with their
     /// writers' names (T-SQL table hints without WITH, "forms(NOLOCK)", as SQL Server takes them).
     /// </summary>
-    public class LetterListIssue47Tests
+    public class LetterListWriterTests
     {
         [Fact]
         public void ASavedLetterIsListedWithItsWriter()
