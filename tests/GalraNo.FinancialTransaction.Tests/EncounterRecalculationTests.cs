@@ -12,7 +12,7 @@ namespace GalraNo.FinancialTransaction.Tests
     // engine first looks for approval tasks still pending on the encounter or its payments (036), then each charge is
     // priced again from the practice's library. A paid encounter of the test's own practice, as in ChargePaymentTests.
     [Collection("FinancialTransactionDatabase")]
-    public class EncounterRecalcIssue44Tests : IDisposable
+    public class EncounterRecalculationTests : IDisposable
     {
         private const string Practice = "9944";
         private const string Enterprise = "E9944";
@@ -27,7 +27,7 @@ namespace GalraNo.FinancialTransaction.Tests
         private readonly Guid chargeId = Guid.NewGuid();
         private readonly string taskId = Guid.NewGuid().ToString().ToUpper();
 
-        public EncounterRecalcIssue44Tests()
+        public EncounterRecalculationTests()
         {
             InstanceMgr.InitializeProcessInstance(new InstanceMgr("GalraNo.FinancialTransaction.Tests"));
             try
