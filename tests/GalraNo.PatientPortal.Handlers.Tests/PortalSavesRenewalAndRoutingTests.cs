@@ -14,9 +14,9 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
-    // Issue 54 (follow-ups): a portal message handed to its handler (138) through the handler list the queue processors
-    // load from the handler assembly, as in PortalSavesIssue54aTests.
-    public class PortalSavesIssue54cTests : IDisposable
+    // A portal message handed to its handler (138) through the handler list the queue processors
+    // load from the handler assembly, as in PortalSavesTests.
+    public class PortalSavesRenewalAndRoutingTests : IDisposable
     {
         private const string Dsn = "Interface58UD2";
         private const string User = "testuser";
@@ -29,7 +29,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Identity = "5C54C000-0000-4000-8000-0000000000D2";
         private const string List = "5C54C000-0000-4000-8000-0000000000D3";
 
-        public PortalSavesIssue54cTests()
+        public PortalSavesRenewalAndRoutingTests()
         {
             Clean();
         }

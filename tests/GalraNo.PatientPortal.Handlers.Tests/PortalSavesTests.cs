@@ -15,9 +15,9 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
-    // Issue 54 (first half): a portal message handed to its handler (138) as the queue processor builds it, on
+    // A portal message handed to its handler (138) as the queue processor builds it, on
     // the server and the client side; the base processor saves the message's object, which stores its row.
-    public class PortalSavesIssue54aTests : IDisposable
+    public class PortalSavesTests : IDisposable
     {
         private const string Dsn = "Interface58UD2";
         private const string User = "testuser";
@@ -36,7 +36,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
             "nx_enroll_request", "nx_appointment_request", "nx_med_renewal", "nx_document_action", "nx_appointment", "nx_appointment_response", "template_images", "nx_routing_rule", "nx_document_push", "medication_definition",
             "pharmacy_definition", "portal_patient_medication", "nx_patient_document" };
 
-        public PortalSavesIssue54aTests()
+        public PortalSavesTests()
         {
             Clean();
         }

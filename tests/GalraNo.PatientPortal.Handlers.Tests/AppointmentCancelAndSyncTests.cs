@@ -15,10 +15,10 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
-    // Issue 61: a practice's cancel of a booked appointment (APT_CANCEL after APTBOOK2), and the systems, enterprises,
+    // A practice's cancel of a booked appointment (APT_CANCEL after APTBOOK2), and the systems, enterprises,
     // practices (SYNC_SYS, SYNC_ENT, SYNC_PRACT) and patients' pharmacies (PATPHARM) their handlers store, two of each,
     // read back from the rows their readers read.
-    public class Issue61PortalObjects : IDisposable
+    public class AppointmentCancelAndSyncTests : IDisposable
     {
         private const string Dsn = "Interface58UD2";
         private const string User = "testuser";
@@ -40,7 +40,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
             new[] { "brilelix_practices", "practice_id", "6101", "6102" }, new[] { "pharmacy_definition", "row_id", PharmA, PharmB }
         };
 
-        public Issue61PortalObjects()
+        public AppointmentCancelAndSyncTests()
         {
             Clean();
         }

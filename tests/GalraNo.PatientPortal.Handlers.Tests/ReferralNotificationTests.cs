@@ -15,13 +15,13 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
-    // Issue 61 item 1: a waiting referral notice (REF-EMAIL) is handed to its 138 handler through the handler list the
+    // A waiting referral notice (REF-EMAIL) is handed to its 138 handler through the handler list the
     // queue processors load (the handler is made with the (config, message, bool) constructor), as in
-    // PortalSavesIssue54aTests; a notice of each kind for a patient of the practice is processed and taken off the
-    // queue (the other three types: Issue61Rx, Issue61RxServer, Issue61Statements). Issue 64 item 2: the patient of each
+    // PortalSavesTests; a notice of each kind for a patient of the practice is processed and taken off the
+    // queue (the other three types: MedicationHistoryTests, MailOrderEligibilityTests, PortalStatementTests). The patient of each
     // notice is mailed the practice's text of its kind, through the server's SMTP SERVER setting (127.0.0.1, port 25),
     // where the test's mail server takes it.
-    public class Issue61Handlers : IDisposable
+    public class ReferralNotificationTests : IDisposable
     {
         private const string Dsn = "Interface58UD2";
         private const string User = "testuser";
@@ -30,7 +30,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Practice = "I61P";
         private const string Person = "61610000-0000-4000-8000-0000000000C1";
 
-        public Issue61Handlers()
+        public ReferralNotificationTests()
         {
             Dispose();
             using (var db = Db())

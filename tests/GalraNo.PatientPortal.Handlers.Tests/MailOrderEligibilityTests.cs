@@ -14,12 +14,12 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
-    // Issue 61 item 1: a practice's mail-order eligibility requests (RX270V2) through both sides of the 138 handler, as
+    // A practice's mail-order eligibility requests (RX270V2) through both sides of the 138 handler, as
     // the export queue (140's LanteToExportQueue) runs them, on the schema version and clearing house rows that db/599
     // ships: the server side records each request and posts it to the mail-order network at clearing house '2', the
     // stand-in stubs/MailOrderEligibility on the README's port 8270 (with a members file holding one of the two
     // patients); the client side writes the 271 it gets back to patient_eligibility, read back for both patients.
-    public class Issue61RxServer : IDisposable
+    public class MailOrderEligibilityTests : IDisposable
     {
         private const string Dsn = "Interface58UD2";
         private const string User = "testuser";
@@ -31,7 +31,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private readonly Process m_Network;
         private readonly string m_Members = Path.GetTempFileName();
 
-        public Issue61RxServer()
+        public MailOrderEligibilityTests()
         {
             Clean();
             File.WriteAllText(m_Members, "LastName\tFirstName\tBirthDate\tZip\tPbmId\tPbmName\tMemberId\tPlanId\tPlanName\tGroupId\tGroupName\tBin\tPcn\tMail\tRetail\n" +

@@ -10,11 +10,11 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
-    // Issue 61 item 1: the client side of the medication-history (RXMEDHIST) requests (the eligibility requests'
-    // round trip is Issue61RxServer's). A request waits in the practice's queue and is handed to its 138 handler through the handler list (as
-    // in Issue61Handlers); the handler is given the reply as the export queue (140's LanteToExportQueue) gives it, and
+    // The client side of the medication-history (RXMEDHIST) requests (the eligibility requests'
+    // round trip is in MailOrderEligibilityTests). A request waits in the practice's queue and is handed to its 138 handler through the handler list (as
+    // in ReferralNotificationTests); the handler is given the reply as the export queue (140's LanteToExportQueue) gives it, and
     // what it keeps of the reply is read back.
-    public class Issue61Rx : IDisposable
+    public class MedicationHistoryTests : IDisposable
     {
         private const string Dsn = "Interface58UD2";
         private const string User = "testuser";
@@ -24,7 +24,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Person = "61610000-0000-4000-8000-0000000000D1";
         private const string HistoryRequest = "6161000000004000800000000000D2A1";
 
-        public Issue61Rx()
+        public MedicationHistoryTests()
         {
             Dispose();
         }

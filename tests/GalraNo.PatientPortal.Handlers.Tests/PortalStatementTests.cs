@@ -14,10 +14,10 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
-    // Issue 61 item 1: STATEMENTS messages handed to their 138 handler through the handler list, as in Issue61Handlers.
+    // STATEMENTS messages handed to their 138 handler through the handler list, as in ReferralNotificationTests.
     // The server takes a site's statement (its statement file attached) and stores it as HTML with the amount due and
     // guarantor read from the file; the client stores the statement the portal sent it. Each reads back from portal_statement.
-    public class Issue61Statements : IDisposable
+    public class PortalStatementTests : IDisposable
     {
         private const string Dsn = "Interface58UD2";
         private const string User = "testuser";
@@ -26,7 +26,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
         private const string Practice = "I61S";
         private const string Person = "61620000-0000-4000-8000-0000000000C1";
 
-        public Issue61Statements()
+        public PortalStatementTests()
         {
             Dispose();
             using (var db = Db())

@@ -14,10 +14,10 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Handlers.Tests
 {
-    // Issue 54 (templates): the online form messages (POLICYUPLD, TPL_MBR_UP, POLICYASGN, TMP_MBR_C) handed to
+    // The online form messages (POLICYUPLD, TPL_MBR_UP, POLICYASGN, TMP_MBR_C) handed to
     // their 138 handlers as the queue processor hands them (a waiting portal message read back by its id), on the
     // local database of db/setup.sh: each handler stores the object it receives.
-    public class PortalTemplatesIssue54bTests : IDisposable
+    public class PortalTemplatesTests : IDisposable
     {
         private const string Dsn = "Interface58UD2";
         private const string User = "testuser";
@@ -32,7 +32,7 @@ namespace GalraNo.PatientPortal.Handlers.Tests
 
         private readonly TestConfig config = new TestConfig(new OdbcDataSource(Dsn, User, Password));
 
-        public PortalTemplatesIssue54bTests()
+        public PortalTemplatesTests()
         {
             Clean();
             using (var db = Db())
