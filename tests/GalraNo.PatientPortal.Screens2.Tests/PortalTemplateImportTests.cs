@@ -12,15 +12,15 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Screens2.Tests
 {
-    // Issue 54 (templates): 011's patient template import, opened through the COM class for a stored assignment,
+    // 011's patient template import, opened through the COM class for a stored assignment,
     // lists the forms of the assignment's set that the patient answered, as they were stored.
-    public class PortalTemplatesIssue54bTests : IDisposable
+    public class PortalTemplateImportTests : IDisposable
     {
         private const string SetId = "54B00000-0000-0000-0000-00000000015E";
         private const string AssignmentId = "54B00000-0000-0000-0000-0000000001A5";
         private static readonly string[] MemberIds = { "54B00000-0000-0000-0000-0000000001B1", "54B00000-0000-0000-0000-0000000001B2" };
 
-        public PortalTemplatesIssue54bTests()
+        public PortalTemplateImportTests()
         {
             PortalHost.Setup();
             Clean();

@@ -9,12 +9,12 @@ using Xunit;
 
 namespace GalraNo.PatientPortal.Screens2.Tests
 {
-    // Issue 64: 011's practice screen model (PracticesDataModel) on a practice with no payment setup and no default
+    // 011's practice screen model (PracticesDataModel) on a practice with no payment setup and no default
     // responses yet: Fetch gives it the setup of "no payment provider" (the provider of the empty Guid), and what the
     // screen saves (that setup and a default response) is what the next Fetch reads.
-    public class Issue64PracticeScreenTests : IDisposable
+    public class PracticeScreenTests : IDisposable
     {
-        public Issue64PracticeScreenTests()
+        public PracticeScreenTests()
         {
             PortalHost.Setup();
             Clean();
@@ -74,7 +74,7 @@ namespace GalraNo.PatientPortal.Screens2.Tests
             }
         }
 
-        // Issue 68: the practice screen's enterprise shows the notification addresses the enterprise holds, and a save
+        // The practice screen's enterprise shows the notification addresses the enterprise holds, and a save
         // with one of them changed keeps the other.
         [Fact]
         public void TheEnterpriseKeepsItsNotificationAddressesThroughTheScreen()
