@@ -12,7 +12,7 @@ namespace GalraNo.PatientPortal.Plugins4.Tests
     // for this machine): an appointment of an evaluation request that was cancelled today is exported as an e-mail stub
     // (258's appointment list) with the patient and the appointment's location and its full address.
     [Collection("portal database")]
-    public class JALNOTIAEmailStubIssue45Tests : IDisposable
+    public class JALNOTIAEmailStubTests : IDisposable
     {
         private const string Dsn = "Interface58UD2";
         private const string EmailStub = "JALNOTIA Email Stub";
@@ -25,7 +25,7 @@ namespace GalraNo.PatientPortal.Plugins4.Tests
         private static readonly string Folder = AppDomain.CurrentDomain.BaseDirectory;
         private static readonly string Export = Path.Combine(Folder, "JALNOTIA45Export");
 
-        public JALNOTIAEmailStubIssue45Tests()
+        public JALNOTIAEmailStubTests()
         {
             Clean();
             Directory.CreateDirectory(Export);
