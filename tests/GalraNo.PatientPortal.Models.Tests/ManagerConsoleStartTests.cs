@@ -16,7 +16,7 @@ namespace GalraNo.PatientPortal.Models.Tests
     // processor as its services): the start looks the services up and connects to the relay before the main form
     // opens. Mono has no Windows service manager, so the look-up fails and the start goes no further; the Services
     // view then lists no service.
-    public class ManagerConsoleIssue45Tests
+    public class ManagerConsoleStartTests
     {
         public class ConsoleStart : MarshalByRefObject
         {
