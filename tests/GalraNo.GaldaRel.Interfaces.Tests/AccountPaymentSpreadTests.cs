@@ -10,7 +10,7 @@ namespace GalraNo.GaldaRel.Interfaces.Tests
     // hands it over) on an account whose guarantor has an encounter with a charge: the account's charges are loaded
     // (ng_express_load_charges, db/505), the payment is spread over them by the practice's patient payment spread and
     // stored in the day's patient-pay batch.
-    public class AccountPaymentIssue44bTests : IDisposable
+    public class AccountPaymentSpreadTests : IDisposable
     {
         private const string Enterprise = "99583", Practice = "9583";
         private const int User = 99583;
@@ -52,7 +52,7 @@ namespace GalraNo.GaldaRel.Interfaces.Tests
             }
         }
 
-        public AccountPaymentIssue44bTests()
+        public AccountPaymentSpreadTests()
         {
             Remove();
             Exec("INSERT INTO enterprise (enterprise_id, enterprise_name, delete_ind) VALUES (?, 'Enterprise 99583', 'N')", Enterprise);

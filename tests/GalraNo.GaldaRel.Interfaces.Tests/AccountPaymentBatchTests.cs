@@ -9,7 +9,7 @@ namespace GalraNo.GaldaRel.Interfaces.Tests
     // model wrapper (001's NextMDEPMBizModel over 113's MITAREXBizModel): the wrapper is given the EPM database's DSN
     // (NGProd, the SQL Server stand-in of db/setup.sh) and the practice's user, and the payment goes into the day's
     // patient-pay batch of the practice, which it finds or makes (batches and batch_groups).
-    public class AccountPaymentIssue44Tests : IDisposable
+    public class AccountPaymentBatchTests : IDisposable
     {
         private const string Enterprise = "99552", Practice = "9552";
         private const int User = 99552;
@@ -48,7 +48,7 @@ namespace GalraNo.GaldaRel.Interfaces.Tests
             }
         }
 
-        public AccountPaymentIssue44Tests()
+        public AccountPaymentBatchTests()
         {
             Remove();
             Exec("INSERT INTO enterprise (enterprise_id, enterprise_name, delete_ind) VALUES (?, 'Enterprise 99552', 'N')", Enterprise);
