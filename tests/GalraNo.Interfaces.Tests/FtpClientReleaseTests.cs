@@ -13,11 +13,11 @@ namespace GalraNo.Interfaces.Tests
     /// (its dll map names it as the library is spelled): the FTP service (245) stops its agents, whose clients are
     /// released, and a client is released when it is disposed.
     /// </summary>
-    public class FtpIssue45Tests : IDisposable
+    public class FtpClientReleaseTests : IDisposable
     {
         private readonly string work = Path.Combine(Path.GetTempPath(), "ifx-ftp45-" + Guid.NewGuid().ToString("N"));
 
-        public FtpIssue45Tests()
+        public FtpClientReleaseTests()
         {
             Directory.CreateDirectory(Path.Combine(work, "in"));
             Directory.CreateDirectory(Path.Combine(work, "out"));
