@@ -10,7 +10,7 @@ namespace GalraNo.Interfaces.NgEpmWrapper.Tests
     // opens the EPM database object from the DSN it is given (NGProd, the SQL Server stand-in that build.sh starts) and
     // the INI in the Windows directory (WINDIR, as the EPM's start command names it), then 211 raises the task of the
     // practice's rule for the interface event and writes the details to it.
-    public class TaskActionIssue44Tests
+    public class InterfaceTaskTests
     {
         private const string PracticeId = "9444";
         private const int AgentTypeAction = 114;
