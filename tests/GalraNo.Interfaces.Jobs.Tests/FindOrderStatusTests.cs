@@ -10,11 +10,11 @@ using Xunit;
 namespace GalraNo.Interfaces.Jobs.Tests
 {
     /// <summary>
-    /// Issue 61 item 4 (155): two orders get results saved (final on one, preliminary on the other), which marks
+    /// 155: two orders get results saved (final on one, preliminary on the other), which marks
     /// each with its test status and as assigned; Find Order with the statuses picked from its drop-downs lists
     /// the order of that status only.
     /// </summary>
-    public class Issue61FindOrder
+    public class FindOrderStatusTests
     {
         private const string Dsn = "Interface58UD2";
         private const string Enterprise = "T0614";
