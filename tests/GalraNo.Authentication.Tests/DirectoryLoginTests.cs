@@ -14,13 +14,13 @@ namespace GalraNo.Authentication.Tests
     /// Directory login (057 through 105's ActiveDirectoryAuthEngine) against the directory stand-in: the domain's users
     /// and passwords in ActiveDirectory.txt of the Windows folder (WINDIR), written here.
     /// </summary>
-    public class Issue55DirectoryLoginTests : IDisposable
+    public class DirectoryLoginTests : IDisposable
     {
         private const string Domain = "clinic55.local";
         private readonly string m_Windows = Path.Combine(Path.GetTempPath(), "Issue55DirectoryLoginTests");
         private readonly string m_OldWindows = Environment.GetEnvironmentVariable("WINDIR");
 
-        public Issue55DirectoryLoginTests()
+        public DirectoryLoginTests()
         {
             Directory.CreateDirectory(m_Windows);
             File.WriteAllLines(Path.Combine(m_Windows, "ActiveDirectory.txt"), new[]
