@@ -43,7 +43,7 @@ namespace ImageGear.Formats3.Tests
             };
         }
 
-        // Issue 24: the file is loaded through the core's format list (refused at the page's
+        // The file is loaded through the core's format list (refused at the page's
         // licence check), read into a page behind the check, and saved through the format list as
         // IFF, plain and run-length coded: each file written reads back with the same pixels and
         // colour map.

@@ -37,7 +37,7 @@ namespace ImageGear.Formats3.Tests
             return file.ToArray();
         }
 
-        // Issue 24: the file is loaded through the core's format list (which asks the licence
+        // The file is loaded through the core's format list (which asks the licence
         // check for the page, refused here), read into a page behind the check, and the page saved
         // through the format list as SGI: its pixels read back unchanged.
         [Fact]

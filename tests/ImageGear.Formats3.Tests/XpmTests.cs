@@ -37,7 +37,7 @@ namespace ImageGear.Formats3.Tests
             };
         }
 
-        // Issue 24: the file is loaded through the core's format list (refused at the page's
+        // The file is loaded through the core's format list (refused at the page's
         // licence check), read into a page behind the check (the colours by their table entry,
         // the named one from the X11 names), and saved through the format list as XPM: the file
         // written reads back with the same pixels and palette.
