@@ -46,7 +46,7 @@ namespace ImageGear.Annotations.Tests
             }
         }
 
-        // Issue 25: a page is saved as ART XML and read back from the stream (the marks it would hold
+        // A page is saved as ART XML and read back from the stream (the marks it would hold
         // are refused above).
         [Fact]
         public void APageIsSavedAsXmlAndReadBack()
@@ -78,7 +78,7 @@ namespace ImageGear.Annotations.Tests
             Assert.Null(ImGearART.LoadPage(stream, 2));
         }
 
-        // Issue 25: the annotations are saved with the image (its TIFF tag 32932) and read back from it.
+        // The annotations are saved with the image (its TIFF tag 32932) and read back from it.
         [Fact]
         public void APageIsSavedWithTheImageAndReadBack()
         {

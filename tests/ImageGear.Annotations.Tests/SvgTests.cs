@@ -20,7 +20,7 @@ namespace ImageGear.Annotations.Tests
             "<?xml version=\"1.0\"?><svg xmlns=\"http://www.w3.org/2000/svg\" width=\"40\" height=\"20\">" +
             "<rect x=\"2\" y=\"3\" width=\"10\" height=\"5\" fill=\"red\"/></svg>";
 
-        // Issue 25: an SVG made here is given to the core to rasterise: no format of the registry
+        // An SVG made here is given to the core to rasterise: no format of the registry
         // claims it (no part holds the SVG format), so the load stops at detection. The SVG reader's
         // document reads it; an element's geometry stops at the hidden string table.
         [Fact]
