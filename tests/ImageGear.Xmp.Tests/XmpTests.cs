@@ -41,7 +41,7 @@ namespace ImageGear.Xmp.Tests
             Assert.StartsWith("Licensing Error", refused.Message);
         }
 
-        // Issue 24: XMP metadata is read and written. The packet is read into a metadata tree on a TIFF
+        // XMP metadata is read and written. The packet is read into a metadata tree on a TIFF
         // page's metadata, taken from there through the page's XMP accessor and set back through it, and
         // written back from the page as a packet holding the same properties.
         [Fact]
