@@ -90,7 +90,7 @@ namespace ImageGear.Dicom.Tests
             return file.ToArray();
         }
 
-        // Issue 25: a DICOM file that the test makes is read. The public factory is refused by the
+        // A DICOM file that the test makes is read. The public factory is refused by the
         // licence. Behind it the format finds the file by its preamble and "DICM"; reading the
         // header stops at the first element, whose dictionary name and value representation are
         // entries of the hidden string table.
