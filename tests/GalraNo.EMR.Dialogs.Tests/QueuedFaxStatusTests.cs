@@ -13,11 +13,11 @@ namespace GalraNo.EMR.Dialogs.Tests
     /// is stamped when it is written (fax_result's create and modify timestamps, db/320), and the dialog's date range
     /// reads the modify timestamp.
     /// </summary>
-    public class FaxStatusIssue47Tests : IDisposable
+    public class QueuedFaxStatusTests : IDisposable
     {
         private readonly string m_Document;
 
-        public FaxStatusIssue47Tests()
+        public QueuedFaxStatusTests()
         {
             Database.Ready();
             Directory.CreateDirectory(Database.FaxQueue);

@@ -15,11 +15,11 @@ namespace GalraNo.EMR.Dialogs.Tests
     /// code of the search added to it, is listed again when the search opens next, and choosing it lists its codes
     /// (ng_search_favorite); a code taken out of the group is no longer listed.
     /// </summary>
-    public class FavoriteGroupsIssue47Tests : IDisposable
+    public class FavoriteGroupsTests : IDisposable
     {
         private static readonly string Library = "14200000-0000-0000-0000-0000000fa047";
 
-        public FavoriteGroupsIssue47Tests()
+        public FavoriteGroupsTests()
         {
             Database.Ready();
             Clean();

@@ -13,12 +13,12 @@ namespace GalraNo.EMR.Dialogs.Tests
     /// saved are read back through 007's LINQ to SQL read of erx_pharm_zip_pairs on the EHR's database connection, and
     /// a pair added is written with its user and listed.
     /// </summary>
-    public class PharmacyDownloadIssue47Tests : IDisposable
+    public class PharmacyZipRadiusTests : IDisposable
     {
         private readonly List<string> m_Messages = new List<string>();
         private readonly Timer m_MessageBoxes = new Timer { Interval = 200 };
 
-        public PharmacyDownloadIssue47Tests()
+        public PharmacyZipRadiusTests()
         {
             Database.Ready();
             Clean();

@@ -15,12 +15,12 @@ namespace GalraNo.EMR.Dialogs.Tests
     /// The diagnosis search's "Delete from Favorite Group" (the grid's menu while a favourite group is listed): the code
     /// leaves the group and the grid, and the group's other codes stay listed.
     /// </summary>
-    public class Issue55FavoriteGroupDeleteTests : IDisposable
+    public class FavoriteGroupDeleteTests : IDisposable
     {
         private static readonly string Library = "14200000-0000-0000-0000-0000000fa055";
         private const string Practice = "0155";
 
-        public Issue55FavoriteGroupDeleteTests()
+        public FavoriteGroupDeleteTests()
         {
             Database.Ready();
             Clean();
