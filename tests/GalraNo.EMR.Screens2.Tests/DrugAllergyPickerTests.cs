@@ -13,9 +13,9 @@ namespace GalraNo.EMR.Screens2.Tests
     /// in the allergen pick list (drug_allergy_picklist) among the kinds checked, and the allergen chosen with OK is the
     /// one the caller reads back.
     /// </summary>
-    public class DrugAllergyIssue47Tests : IDisposable
+    public class DrugAllergyPickerTests : IDisposable
     {
-        public DrugAllergyIssue47Tests()
+        public DrugAllergyPickerTests()
         {
             Database.Ready();
             Database.Execute("DELETE FROM drug_allergy_picklist WHERE allergy_id LIKE '947%'");

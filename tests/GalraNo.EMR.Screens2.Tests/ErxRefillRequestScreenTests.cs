@@ -12,11 +12,11 @@ namespace GalraNo.EMR.Screens2.Tests
     /// practice's requests through ng_ss_get_unmatched_requests with the four arguments its data access passes (user,
     /// enterprise, practice, provider; no exclusion flag).
     /// </summary>
-    public class RefillRequestIssue47Tests
+    public class ErxRefillRequestScreenTests
     {
         private static readonly Guid Provider = new Guid("20100000-0000-0000-0000-00000000e247");
 
-        public RefillRequestIssue47Tests()
+        public ErxRefillRequestScreenTests()
         {
             Database.Ready();
         }
