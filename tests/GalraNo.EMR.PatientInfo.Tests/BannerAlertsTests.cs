@@ -16,12 +16,12 @@ namespace GalraNo.EMR.PatientInfo.Tests
     /// The banner's alerts: the patient's EHR alerts (patient_alerts_ehr with their alert types) listed by the alerts
     /// button's hover, and the cardiology and ophthalmology templates' alert lists (card_alerts_, eyealertlist_).
     /// </summary>
-    public class BannerAlertsIssue47Tests : IDisposable
+    public class BannerAlertsTests : IDisposable
     {
         private static readonly Guid PatientId = new Guid("09000000-0000-0000-0000-000000000047");
         private const string AlertType = "09470000-0000-0000-0000-000000000001";
 
-        public BannerAlertsIssue47Tests()
+        public BannerAlertsTests()
         {
             Database.Ready();
             Clean();

@@ -18,13 +18,13 @@ namespace GalraNo.EMR.PatientInfo.Tests
     /// the chart (patient_alerts on the person) and of the guarantor's account (patient_alerts on the account that the
     /// patient's guarantor and guarantor kind name).
     /// </summary>
-    public class Issue55BannerEpmAlertsTests : IDisposable
+    public class BannerEpmAlertsTests : IDisposable
     {
         private static readonly Guid PatientId = new Guid("09000000-0000-0000-0000-000000000055");
         private static readonly Guid GuarantorId = new Guid("09000000-0000-0000-0000-000000000056");
         private const string AccountId = "09550000-0000-0000-0000-000000000001";
 
-        public Issue55BannerEpmAlertsTests()
+        public BannerEpmAlertsTests()
         {
             Database.Ready();
             Clean();
