@@ -14,11 +14,11 @@ namespace GalraNo.EMR.Tests
     /// approval queue a user works as their delegate, as the approval queue lists them (269).
     /// </summary>
     [Collection("Database")]
-    public class TaskSetupIssue47Tests : IDisposable
+    public class WorkgroupAndDelegateTests : IDisposable
     {
         private const int Workgroup = 92147;
 
-        public TaskSetupIssue47Tests()
+        public WorkgroupAndDelegateTests()
         {
             Database.Ready();
             Clean();
