@@ -1,4 +1,4 @@
-// Written for the build from its callers (XpmCodec.cs, XpmCodec.2.cs): the halves of XpmCodec that the
+// Written for the build from its callers (XpmCodec.cs, XpmCodec.Header.cs): the halves of XpmCodec that the
 // files use and no part holds: the format's identity in the format list, the keywords of the public
 // XPM layouts (the XPM1 "#define name_width" lines, the XPM3 "/* XPM */" C array with its values
 // line "width height ncolors cpp [x_hotspot y_hotspot] [XPMEXT]", the colour keys and the None

@@ -1,4 +1,4 @@
-// The control's events that AxH5ocxLib.cs raises and AxInterop.H5ocxLib.2.cs does not declare (HScroll to Spacing,
+// The control's events that AxH5ocxLib.cs raises and AxInterop.H5ocxLib.Events.cs does not declare (HScroll to Spacing,
 // the class's DefaultEvent Align among them), each on the field that its RaiseOn method reads.
 namespace AxH5ocxLib {
 

@@ -17,7 +17,7 @@ namespace GalraNo.Authentication.Tests
     public class DirectoryLoginTests : IDisposable
     {
         private const string Domain = "clinic55.local";
-        private readonly string m_Windows = Path.Combine(Path.GetTempPath(), "Issue55DirectoryLoginTests");
+        private readonly string m_Windows = Path.Combine(Path.GetTempPath(), "DirectoryLoginTests");
         private readonly string m_OldWindows = Environment.GetEnvironmentVariable("WINDIR");
 
         public DirectoryLoginTests()

@@ -117,14 +117,14 @@ Public Class PracticePrefsTests
             Try
                 Dim messages = Open(s, Sub(form)
                                            CType(Member(form, "chkSSNDup"), CheckBox).CheckState = CheckState.Checked
-                                           CType(Member(form, "txtCustomStatusBarText"), Control).Text = "Issue 52 Bar"
+                                           CType(Member(form, "txtCustomStatusBarText"), Control).Text = "Practice Bar"
                                            SelectCode(Member(form, "cboMedNecState"), "CA")
                                            CType(Member(form, "chkBillEncDiags"), CheckBox).CheckState = CheckState.Checked
                                            CType(Member(form, "txtBillFrequency"), Control).Text = "7"
                                            SelectCode(Member(form, "cboFacilityType"), "7")
                                            ShowPage(form, 3)
                                            CType(Member(form, "chkShowVisitNumber"), CheckBox).CheckState = CheckState.Checked
-                                           CType(Member(form, "txtStateUD1"), Control).Text = "Issue 52 Line"
+                                           CType(Member(form, "txtStateUD1"), Control).Text = "Practice Line"
                                            CallByName(Member(form, "cboStmtAging"), "ListIndex", CallType.Let, 1)
                                            ' The minimum percent and the check boxes read after it (order by name, full name).
                                            CType(Member(form, "_chkState_9"), CheckBox).CheckState = CheckState.Checked
@@ -135,14 +135,14 @@ Public Class PracticePrefsTests
                                        End Sub, failure)
                 Assert.Null(failure)
                 Assert.Equal("", String.Join(" / ", messages))
-                Assert.Equal("Y|Issue 52 Bar|CA|Y|7|7", s.Value("SELECT ss_dup_chk_ind || '|' || custom_statusbar_text || '|' || medical_necessity_state || '|' || bill_enc_diags_ind || '|' || ub_typeofbill_pos3 || '|' || ub_typeofbill_pos1 FROM practice_misc WHERE practice_id = @p0", PracticeId))
+                Assert.Equal("Y|Practice Bar|CA|Y|7|7", s.Value("SELECT ss_dup_chk_ind || '|' || custom_statusbar_text || '|' || medical_necessity_state || '|' || bill_enc_diags_ind || '|' || ub_typeofbill_pos3 || '|' || ub_typeofbill_pos1 FROM practice_misc WHERE practice_id = @p0", PracticeId))
                 Dim aging = CStr(s.Value("SELECT stmt_aging_type FROM practice_forms WHERE practice_id = @p0", PracticeId))
-                Assert.Equal("Y|Issue 52 Line", s.Value("SELECT f.stmt_show_visit_nbr_ind || '|' || d.def_stmt_info FROM practice_forms f, practice_defaults d WHERE f.practice_id = @p0 AND d.practice_id = f.practice_id", PracticeId))
+                Assert.Equal("Y|Practice Line", s.Value("SELECT f.stmt_show_visit_nbr_ind || '|' || d.def_stmt_info FROM practice_forms f, practice_defaults d WHERE f.practice_id = @p0 AND d.practice_id = f.practice_id", PracticeId))
                 ' Another EPM session's caches (this one's keep what they read at the screen's load until their refresh).
                 Dim db As New GalraNo.Epm.Components.Odbc.NGEPMCDB()
                 db.MMMisc = s.Misc
                 Assert.Equal(-1S, db.DBInitEnvironment())
-                Assert.Equal("Issue 52 Bar", CStr(db.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmCustomStatusbarText)))
+                Assert.Equal("Practice Bar", CStr(db.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmCustomStatusbarText)))
                 Assert.Equal("7", CStr(db.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmUBTypeOfBillPos1)))
                 Assert.Equal(aging, CStr(db.GetPracticePref(GalraNo.Epm.Components.App.PreferenceKeyID.mmStmtAgingType)))
 
@@ -157,7 +157,7 @@ Public Class PracticePrefsTests
                             CType(Member(form, "cmdCancel"), Button).PerformClick()
                         End Sub, failure)
                 Assert.Null(failure)
-                Assert.Equal("Checked|Issue 52 Bar|Checked|7|Checked|Issue 52 Line|1|25.00%|Checked|Checked", shown)
+                Assert.Equal("Checked|Practice Bar|Checked|7|Checked|Practice Line|1|25.00%|Checked|Checked", shown)
             Finally
                 Clean(s)
             End Try

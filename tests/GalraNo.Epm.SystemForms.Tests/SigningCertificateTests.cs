@@ -48,7 +48,7 @@ namespace GalraNo.Epm.SystemForms.Tests
             string key = Path.Combine(m_Folder, "key.pem"), cert = Path.Combine(m_Folder, "cert.pem"), pfx = Path.Combine(m_Folder, "cert.pfx");
             for (int i = 0; ; i++)
             {
-                Openssl("req -x509 -newkey rsa:2048 -nodes -keyout " + key + " -out " + cert + " -days 2 -subj /CN=Issue47");
+                Openssl("req -x509 -newkey rsa:2048 -nodes -keyout " + key + " -out " + cert + " -days 2 -subj /CN=SigningCertificateTests");
                 Openssl("pkcs12 -export -inkey " + key + " -in " + cert + " -out " + pfx + " -passout pass:" + password
                     + " -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1");
                 byte[] exported = new X509Certificate2(pfx, password, X509KeyStorageFlags.Exportable).Export(X509ContentType.Pfx, password);

@@ -3,7 +3,7 @@ using App.Metadata;
 
 namespace ImageGear.Core
 {
-#if VECTOR_ORIENTATION_ENUM // ImGearOrientationModes of another version: the one in ImGearTypes.2.cs is built
+#if VECTOR_ORIENTATION_ENUM // ImGearOrientationModes of another version: the one in ImGearTypes.Public.cs is built
 	/// <summary>
 	/// Enumerates vector orientation options.
 	/// </summary>
