@@ -221,6 +221,7 @@ namespace GalraNo.GaldaRel.Interfaces
       public GaldaRelRosettaInterfaceFactory(string agentName, string dsnName, string userName, string password, string logName, string logDirectory, string logArchiveDir, LogLevel threshold, string logFileInd=null)
       {
          m_LogFileInd=logFileInd;
+         this.m_Agents = new Dictionary<int, NextMDIMHInterfaceAgentBase>();
 
          bool encrypted=true;
          try
