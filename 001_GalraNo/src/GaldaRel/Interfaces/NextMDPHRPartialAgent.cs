@@ -238,8 +238,9 @@ namespace GalraNo.GaldaRel.Interfaces
 					}
 					catch (Exception ex)
 					{
-						// An error during the exportability check is only logged; skipQueueEntry
-						// stays false, so the entry still goes on to export.
+						// An error during the exportability check is logged and the entry is
+						// skipped for this cycle.
+						skipQueueEntry = true;
 						ExceptionHandler.HandleException(ex, m_TxtLogger.logName);
 					}
 				}
@@ -263,7 +264,7 @@ namespace GalraNo.GaldaRel.Interfaces
 							// message, encounter id; the FAILURE row below uses the same order.
 							string[] keys =
                             {
-                                queueEntry.QueueID.ToString(), "SUCCESS", queueEntry.PracticeID,
+                                queueEntry.QueueID.ToString(), "FAILURE", queueEntry.PracticeID,
                                 queueEntry.PersonID.ToString(), Message, queueEntry.EncounterID.ToString()
                             };
 
@@ -305,6 +306,10 @@ namespace GalraNo.GaldaRel.Interfaces
 								sqlQry.ParameterCollection.Add(new ParameterSql("@EncId", queueEntry.EncounterID.ToString(), DbDataTypes.CHAR));
 
 								int exportedCount = dbClient.ExecuteNonQuery(sqlQry);
+								if (exportedCount > 0)
+								{
+									keys[1] = "SUCCESS";
+								}
 							}
 						}
 						else
@@ -398,6 +403,7 @@ namespace GalraNo.GaldaRel.Interfaces
                            )
                     ) 
              ) 
+)
 ORDER  BY iq.create_timestamp"; //this must be the last in the query
         #region ** constructor
 
@@ -499,7 +505,7 @@ ORDER  BY iq.create_timestamp"; //this must be the last in the query
                 paramsList.Add(new SmartParam("@timeOut", timeOut));
             }
 
-            bldr.Append(intrfQueueSelectQuery);
+            bldr.Append(" (" + intrfQueueSelectQuery);
 
             using (SmartDataTable queueEntriesIdsDT = new SmartDataTable(bldr.ToString(), db, paramsList.ToArray()))
             {
