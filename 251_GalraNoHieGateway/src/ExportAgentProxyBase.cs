@@ -132,9 +132,9 @@ namespace GalraNo.Hie.Gateway
             if (this.OnQueueEntryAvailable != null)
             {
                 this.OnQueueEntryAvailable(this, new QueueEntryEventArgs(queueEntry));
-                // OnBatchComplete is raised without a null check, so it must have a subscriber
-                // whenever OnQueueEntryAvailable does.
-                this.OnBatchComplete(this, new EventArgs());
+                // OnBatchComplete is raised only when it has a subscriber of its own.
+                if (this.OnBatchComplete != null)
+                    this.OnBatchComplete(this, new EventArgs());
             }
             if (queueEntry.State != QueueEntryState.State.ERROR.ToString())
             {

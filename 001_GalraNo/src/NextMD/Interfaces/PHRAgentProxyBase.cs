@@ -106,8 +106,9 @@ namespace GalraNo.NextMD.Interfaces
                 OnQueueEntryAvailable(this, new QueueEntryEventArgs(queueEntry));
 
                 // OnBatchComplete is raised only when OnQueueEntryAvailable has a subscriber, and
-                // it is invoked without a null check.
-                OnBatchComplete(this, new EventArgs());
+                // only when it has a subscriber of its own.
+                if (OnBatchComplete != null)
+                    OnBatchComplete(this, new EventArgs());
             }
 
             // State is compared as the enum's name string, since the entry stores its state as
