@@ -62,7 +62,7 @@ namespace GalraNo.Shared.ReportSnapshot
             sSqlStmt.Append("FROM report_snapshots ");
             sSqlStmt.Append("WHERE enterprise_id = @enterprise_id ");
             sSqlStmt.Append("AND practice_id = @practice_id ");
-            sSqlStmt.Append("ORDER BY create_timestamp DESC");
+            sSqlStmt.Append("ORDER BY report_snapshots.create_timestamp DESC");
             using (DatabaseClient oDataLayer = new DatabaseClient(InstanceMgr.ProcessInstance))
             {
                 // On failure, rows already added stay in the list. The error is shown unless
