@@ -63,7 +63,10 @@ namespace GalraNo.Shared.ReportSnapshot
                     {
                         MessageBox.Show(ee.ToString());
                     }
-
+                    else
+                    {
+                        throw;
+                    }
 
                 }
 
@@ -108,6 +111,7 @@ namespace GalraNo.Shared.ReportSnapshot
             }
             catch (Exception ee)
             {
+                moSnapshot = null;
                 if (!moMisc.SilentMode)
                 {
                     MessageBox.Show(ee.ToString());
