@@ -218,7 +218,7 @@ namespace GalraNo.Shared.PermissionSets
 
 			if (PermissionType != PERMISSION_TOKEN_TYPE.SYSTEM_TOKEN)
 			{
-				if (nIndex > m_pszTemplateTokens.Count - 1)
+				while (nIndex > m_pszTemplateTokens.Count - 1)
 				{
 					short[] NoPermissions = new short[TOKEN_STRING_SIZE + 1];
 					for (int j = 0; j <= (TOKEN_STRING_SIZE - 1); ++j)
