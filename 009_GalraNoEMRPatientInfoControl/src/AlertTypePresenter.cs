@@ -387,9 +387,9 @@ namespace GalraNo.EMR.PatientInfoControl
 
         private int IsDuplicate(AlertMessages myMessage)
         {
-            // Counts live messages (Delete_Ind false) with the same type and description among the
+            // Counts other live messages (Delete_Ind false, different Id) with the same type and description among the
             // current-practice list only. Descriptions must match exactly, including case.
-            var ismatch = mAlertMessagesModel.Where(msg => msg.AlertTypeID == myMessage.AlertTypeID && msg.Description == myMessage.Description && msg.Delete_Ind == false).ToList();
+            var ismatch = mAlertMessagesModel.Where(msg => msg.Id != myMessage.Id && msg.AlertTypeID == myMessage.AlertTypeID && msg.Description == myMessage.Description && msg.Delete_Ind == false).ToList();
             return ismatch.Count;
             
         }
