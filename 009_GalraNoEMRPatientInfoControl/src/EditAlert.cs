@@ -178,11 +178,16 @@ namespace GalraNo.EMR.PatientInfoControl
         #endregion event
         
         /// <summary>
-        /// Any edit to the comment enables saving, even when it leaves the text blank.
+        /// Any edit to the comment enables saving, even when it leaves the comment blank, provided
+        /// the description is not blank.
         /// </summary>
         private void txtComments_TextChanged(object sender, EventArgs e)
         {
             mIsDirty = true;
+            if (txtAlertMessage.Text.Trim() == string.Empty)
+            {
+                mIsDirty = false;
+            }
             btnOK.Enabled = mIsDirty;
             this.ultraToolbarsManager1.Toolbars[0].Tools["Save  Close"].SharedProps.Enabled = mIsDirty;
         }
