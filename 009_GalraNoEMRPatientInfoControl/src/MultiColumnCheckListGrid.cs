@@ -90,7 +90,7 @@ namespace GalraNo.EMR.PatientInfoControl
                     column = column + 1;
                     // With a single type Count/2 is 0, so the check never matches and all types
                     // stay on the first band.
-                    if (column == (myAlertTypes.Count / 2))
+                    if (row == 0 && column == (myAlertTypes.Count / 2))
                     {
                         column = 0;
                         row = 2;
