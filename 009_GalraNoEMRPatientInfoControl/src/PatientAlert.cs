@@ -211,16 +211,16 @@ namespace GalraNo.EMR.PatientInfoControl
             }
         }
         /// <summary>
-        /// "U" is written by hand only for new alerts; saved ones get it from the Parse handler on
+        /// The value is written by hand only for new alerts; saved ones get it from the Parse handler on
         /// the binding.
         /// </summary>
         private void radProvider_CheckedChanged(object sender, EventArgs e)
         {
             UpdateStatusFlag();
             radUsers.Checked = !radProvider.Checked;
-            if (mEditableAlert.ObjectStatus == EHRAlertModel.EHRAlertStatusFlag.New &&radUsers.Checked)
+            if (mEditableAlert.ObjectStatus == EHRAlertModel.EHRAlertStatusFlag.New)
             {
-                mEditableAlert.Acknowledge_By = "U";
+                mEditableAlert.Acknowledge_By = radUsers.Checked ? "U" : "P";
             }
         }
         /// <summary>
