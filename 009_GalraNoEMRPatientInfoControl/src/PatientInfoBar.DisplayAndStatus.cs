@@ -805,9 +805,9 @@ namespace GalraNo.EMR.PatientInfoControl
         private void UpdateObgynDetails(PersonData personData, bool refreshAll,
                                         HashSet<string> tableNames)
         {
-            // With a refresh requested and null person data, the dereference below throws; only
-            // the non-refresh null case is skipped.
-            if (!refreshAll && personData == null)
+            // Without person data there is nothing to update, whether or not a refresh was
+            // requested.
+            if (personData == null)
             {
                 return;
             }
