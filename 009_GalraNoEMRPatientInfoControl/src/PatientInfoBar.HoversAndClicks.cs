@@ -72,7 +72,7 @@ namespace GalraNo.EMR.PatientInfoControl
                 };
 
                 // A new worker is created on every refresh and replaces the previous reference; an
-                // earlier worker still running is not cancelled here.
+                // earlier worker still running has its result ignored.
                 m_bwThread = new System.ComponentModel.BackgroundWorker()
                     {
                         WorkerSupportsCancellation = true
@@ -120,6 +120,9 @@ namespace GalraNo.EMR.PatientInfoControl
                 // here while the tooltip calls go through Invoke.
                 m_bwThread.RunWorkerCompleted += (csender, ec) =>
                 {
+                    // A worker replaced by a later refresh leaves the badge to the newer worker.
+                    if (!ReferenceEquals(csender, m_bwThread)) return;
+
                     // Any exception from the sleep, client construction or HasNewData call arrives
                     // here as ec.Error rather than escaping the worker.
                     if (ec.Error != null)
