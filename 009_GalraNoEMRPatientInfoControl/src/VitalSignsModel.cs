@@ -276,13 +276,13 @@ namespace GalraNo.EMR.PatientInfoControl
             add
             {
                 // Handlers are kept in a private delegate so OnPropertyChanged can raise them.
-                // Wrapping in a new delegate still lets remove find a matching handler, because
+                // The handler is stored as passed, so remove finds a matching handler, because
                 // delegate equality compares target and method.
-                mPropertyChanged += new PropertyChangedEventHandler(value);
+                mPropertyChanged += value;
             }
             remove
             {
-                mPropertyChanged -= new PropertyChangedEventHandler(value);
+                mPropertyChanged -= value;
             }
         }
         
