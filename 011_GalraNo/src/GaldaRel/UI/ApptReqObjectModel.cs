@@ -269,11 +269,11 @@ namespace GalraNo.GaldaRel.UI
 
         private void FetchProxy(ClientDatabaseConnection cdb, GaldaRelAppointmentRequest obj)
         {
-            // Once a proxy has been loaded it is kept, so a second Fetch or FetchDeleted on the
-            // same instance leaves the earlier request's proxy in place.
+            // A proxy loaded for an earlier request is cleared, so a second Fetch or FetchDeleted
+            // on the same instance shows only the current request's proxy.
             if (m_ProxyPerson != null)
             {
-                return;
+                m_ProxyPerson = null;
             }
             if (string.IsNullOrEmpty(obj.ProxyId))
             {
