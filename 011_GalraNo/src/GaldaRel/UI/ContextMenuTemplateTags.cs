@@ -174,8 +174,8 @@ namespace GalraNo.GaldaRel.UI
             // box or the callback reports something to undo.
             if (ExternalUndoEnabled == null)
                 this.Items[m_UndoInd].Enabled = true;
-            else
-                this.Items[m_UndoInd].Enabled = m_TextBox.CanUndo || ExternalUndoEnabled();
+            else if (m_TxtBMenuesFlag)
+                this.Items[m_UndoInd].Enabled = (m_TextBox != null && m_TextBox.CanUndo) || ExternalUndoEnabled();
             base.OnOpened(e);
         }
 
