@@ -95,6 +95,7 @@ namespace GalraNo.GaldaRel.UI.Custom_Controls
 			{
 				// Load the documents
                 m_Documents = new EMRPatientDocumentCollection(enterpriseConnection, GaldaRelSessionGlobals.Instance.CurrentPracticeEmrId, currentEnrollment.Person.Id);
+                m_AlDocuments = new NGWebArrayList<NGWebObject>();
                
                 foreach (NGWebObject _objEMRPatientDocument in m_Documents)
                 {
@@ -297,6 +298,7 @@ namespace GalraNo.GaldaRel.UI.Custom_Controls
 					{
 						TreeNode node = rootIcsImgNode.Nodes.Add(img.Id, img.Name, 5, 4);
 						node.Tag = img;
+						node.Checked = IsICSImageSelected(img);
 					}
 				}
 			}
