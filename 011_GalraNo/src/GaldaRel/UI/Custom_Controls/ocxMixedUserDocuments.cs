@@ -836,6 +836,7 @@ namespace GalraNo.GaldaRel.UI.Custom_Controls
                     return true;
                 }
 
+                ocxNothingSelected1.Visible = false;
                 GaldaRelSessionGlobals objGlobals = new GaldaRelSessionGlobals();
                 objGlobals.CurrentPractice = Session.CurrentPractice;
                 objGlobals.CurrentUser = Session.CurrentUser;
