@@ -59,18 +59,18 @@ namespace GalraNo.GaldaRel.UI
             string[] values;
             int order = 0;
 
-            // Entries are applied by position; an entry that does not parse is skipped, but more
-            // entries than columns will index past the end.
+            // Entries are applied by position; an entry that does not parse is skipped, and
+            // entries beyond the last column are ignored.
             values = item.ColumnOrder.Split(',');
 
-            for (int i = 0; i < values.Length; i++)
+            for (int i = 0; i < values.Length && i < Grid.Columns.Count; i++)
             {
                 if (int.TryParse(values[i], out order)) { Grid.Columns[i].DisplayIndex = order; }
             }
 
 			values	=	item.ColumnWidths.Split(',');
 
-			for ( int i = 0; i < values.Length; i++ ) {
+			for ( int i = 0; i < values.Length && i < Grid.Columns.Count; i++ ) {
 				if ( int.TryParse(values[i], out order) ) { Grid.Columns[i].Width  =   order; }
 			}
 
