@@ -660,7 +660,7 @@ namespace GalraNo.GaldaRel.UI
 		{
 			SaveDefaultResponse(GetNewDfltCategName(), "<New Default Response>", "<Type Response Here>");
 			TreeNode selNode = m_Tree.SelectedNode;
-			if (selNode != null || selNode.Tag != null)
+			if (selNode != null && selNode.Tag != null)
 				TryRenameItem();
 		}
 
@@ -1093,7 +1093,7 @@ namespace GalraNo.GaldaRel.UI
 			}
 
 			selNode = m_Tree.SelectedNode;
-			if (selNode != null || selNode.Tag != null)
+			if (selNode != null && selNode.Tag != null)
 				TryRenameItem();
 		}
 
@@ -1379,7 +1379,8 @@ namespace GalraNo.GaldaRel.UI
 		private List<GaldaRelPracticeDefaultResponse> GetSubCategoryItems(string subCategory)
 		{
 			Predicate<GaldaRelPracticeDefaultResponse> sameCat = delegate(GaldaRelPracticeDefaultResponse cmpData){ 
-				return string.Compare(cmpData.SubCategory.Trim(), subCategory.Trim(), m_caseInsensitiveFlag) == 0;};
+				return string.Compare(cmpData.SubCategory.Trim(), subCategory.Trim(), m_caseInsensitiveFlag) == 0 &&
+					UtilityFunctions.GuidCompare(cmpData.OwnerId, m_ownerId);};
 			List<GaldaRelPracticeDefaultResponse> itemsToDelete = m_Responses.FindAll(sameCat);
 			return itemsToDelete;
 		}
@@ -1763,7 +1764,7 @@ namespace GalraNo.GaldaRel.UI
 				{
 					m_Tree_DoubleClick(this, null);
 				}
-				else if (e.KeyCode == Keys.Delete)
+				else if (e.KeyCode == Keys.Delete && ParentRootNode(m_Tree.SelectedNode).Text != "Practice Defined")
 				{
 					DeleteDefaultResponse();
 				}
