@@ -389,9 +389,11 @@ namespace GalraNo.GaldaRel.UI
             DialogResult dr = MessageBox.Show("Are you sure you want to restore to the default message?", "Restore to Default Message", MessageBoxButtons.OKCancel);
             if (dr != DialogResult.OK) { return; }
 
-            // Assumes the text is a GaldaRelPracticeWebText; setting the box text raises
+            // Only a GaldaRelPracticeWebText has a default; setting the box text raises
             // TextChanged, so the restore goes through the usual save and undo path.
-            this.txtTemplate.Text = (this.m_WebText as GaldaRelPracticeWebText).DefaultValue;
+            GaldaRelPracticeWebText practiceText = this.m_WebText as GaldaRelPracticeWebText;
+            if (practiceText == null) { return; }
+            this.txtTemplate.Text = practiceText.DefaultValue;
         }
 
         private void EmailTemplateEditor_Enter(object sender, EventArgs e)
