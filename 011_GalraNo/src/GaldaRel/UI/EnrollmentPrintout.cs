@@ -245,7 +245,7 @@ namespace GalraNo.GaldaRel.UI
             {
                 string sPath = GalraNo.NextMD.Core.UtilityFunctions.GetExecutableFolder();
                 sPath = Path.Combine(sPath, sImage);
-                sImage = "<br><br><ul><img src=\"" + (File.Exists(sPath) ? "file:///" : "https://www.portal.example/_App_Images/") + sImage + "\"></ul><br><br>";
+                sImage = "<br><br><ul><img src=\"" + (File.Exists(sPath) ? "file:///" + sPath : "https://www.portal.example/_App_Images/" + sImage) + "\"></ul><br><br>";
             }
 
             return sImage;
