@@ -19,9 +19,8 @@ namespace GalraNo.GaldaRel.UI
 
         public GaldaRelConfig()
         {
-            // An empty dictionary is created here, so the null checks below do not trigger a fetch
-            // until m_Options is set to null.
-            m_Options	=	new ConfigurationOptionDictionary();
+            // No dictionary is created here, so the null checks below trigger a fetch on first use.
+            m_Options	=	null;
         }
 
         [Browsable(true)]
