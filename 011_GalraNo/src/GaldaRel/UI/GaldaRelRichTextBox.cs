@@ -31,9 +31,9 @@ namespace GalraNo.GaldaRel.UI
 			if(drgevent.Data.GetDataPresent("Text") && this.ConvertDroppedText != null)
 			{
 				string text = this.ConvertDroppedText((string)drgevent.Data.GetData("Text"));
-				// SetData with no format name stores the value under its runtime type, a string,
-				// which the base drop then reads.
-				drgevent.Data.SetData(text);
+				// SetData with the "Text" format name replaces the dragged text, which the base
+				// drop then reads.
+				drgevent.Data.SetData("Text", text);
 			}
 			base.OnDragDrop (drgevent);
 		}
