@@ -132,7 +132,7 @@ namespace GalraNo.GaldaRel.UI
 				else if (item.RequestedPriority == AppointmentPriorities.High)
 					row.Cells[m_colRequestPriority.Index].Value	= m_ilBitmaps.Images[m_ImgExclamation];
 
-				row.Cells[m_colSentWhen.Index].Value = UtilityFunctions.GetLocalDateTime(item.ResponseTimestamp).Value.ToString();
+				row.Cells[m_colSentWhen.Index].Value = item.ResponseTimestamp.HasValue ? UtilityFunctions.GetLocalDateTime(item.ResponseTimestamp).Value.ToString() : String.Empty;
 				row.Cells[m_colPatientName.Index].Value				= item.PatientLastName + ", " + item.PatientFirstName;
 				row.Cells[m_colSuggestedProvider.Index].Value	= item.SuggestedOnlineIdName;
 				row.Cells[m_colResponse.Index].Value					= item.Message;
