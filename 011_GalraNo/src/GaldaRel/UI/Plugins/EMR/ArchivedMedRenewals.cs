@@ -397,6 +397,8 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
 					m_mnuAddToNewEncounter.Enabled = false;
 				}
 
+				m_mnuGoToChart.Enabled = m_mnuAddToExistingEncounter.Visible = m_mnuAddToNewEncounter.Visible = true;
+
 				// If any selected item is restricted, the chart actions are disabled and both
 				// add-to-encounter items are hidden. Passing false checks without notifying the
 				// user.
