@@ -423,8 +423,8 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                    
                     m_FirstActivation = false;
                     this.PopulateGrid();
-                    GaldaRelEvents.AppointmentRequestOpened.Subscribe(AppointmentRequestOpened);
                 }
+                GaldaRelEvents.AppointmentRequestOpened.Subscribe(AppointmentRequestOpened);
             }
             catch (Exception ex)
             {

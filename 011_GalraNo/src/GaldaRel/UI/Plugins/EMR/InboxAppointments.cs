@@ -425,6 +425,9 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                 m_mnuAddToChart.CurrentEmrLocationId = Session.CurrentEmrLocationId;
                 m_mnuAddToChart.CustomizeMenu(m_ocxApptRequestGrid.SelectedItems.Count, m_ocxApptRequestGrid.SelectedItems.ToArray());
                 m_mnuAddToChart.ShowUpdateOriginalEnc = true;
+                m_mnuAddToChart.Enabled =
+                m_mnuAddToEncounter.Visible = m_mnuAddToEncounter.Enabled =
+                    true;
 
                 //*************
                 // Grey out items if there are not any selected items in the grid
@@ -606,10 +609,9 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                     }
                     m_FirstActivation = false;
                     PopulateGrid();
-                    // The subscription is made once here but removed on every Deactivate. After
-                    // the first deactivation, later activations do not subscribe again.
-                    GaldaRelEvents.AppointmentRequestOpened.Subscribe(AppointmentRequestOpened);
                 }
+                // The subscription is made on every activation and removed on every Deactivate.
+                GaldaRelEvents.AppointmentRequestOpened.Subscribe(AppointmentRequestOpened);
             }
             catch (Exception ex)
             {
@@ -1110,13 +1112,13 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
 
         private void forwardToolStripMenuItem_Click(object sender, EventArgs e)
         {
+            if (m_ocxApptRequestGrid.SelectedItems.Count == 0) return;
             ForwardMessage();            
         }
 
         private void ForwardMessage()
         {
-            // This assumes at least one item is selected. With an empty selection the exception is
-            // thrown outside the try block.
+            // This assumes at least one item is selected; the callers make sure of it.
             GaldaRelAppointmentRequest req = m_ocxApptRequestGrid.SelectedItems[0];            
             try
             {
