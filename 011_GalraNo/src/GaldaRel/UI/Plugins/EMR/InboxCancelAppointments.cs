@@ -94,7 +94,7 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                 this.GridEventsEnabled = false;
                 this.GridEventsEnabled = true;
 
-                m_RefreshMenuEnabled = false;
+                this.RefreshMenuEnabled = false;
                 this.RefreshMenuEnabled = true;
             }
             catch (Exception ex)
@@ -416,6 +416,8 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                 m_mnuAddToChart.CustomizeMenu(m_ocxApptRequestGrid.SelectedItems.Count, m_ocxApptRequestGrid.SelectedItems.ToArray());
                 m_mnuAddToChart.ShowUpdateOriginalEnc = true;
 
+                m_mnuAddToChart.Enabled = m_mnuAddToEncounter.Visible = m_mnuAddToEncounter.Enabled = true;
+
                 // With nothing selected, every action that needs an item is disabled. The filter
                 // toggles and Refresh stay usable.
                 if (m_ocxApptRequestGrid.SelectedItems.Count == 0)
@@ -619,10 +621,10 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                     // still prevents this setup from running again.
                     m_FirstActivation = false;
                     this.PopulateGrid();
-
-                    // Items do not update when a response is made from the Authorization patient list. EPM-3527
-                    GaldaRelEvents.AppointmentRequestOpened.Subscribe(this.AppointmentRequestOpened);
                 }
+
+                // Items do not update when a response is made from the Authorization patient list. EPM-3527
+                GaldaRelEvents.AppointmentRequestOpened.Subscribe(this.AppointmentRequestOpened);
             }
             catch (Exception err)
             {
