@@ -333,7 +333,9 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
                 {
                     string msg = m_ocxApptResponseGrid.SelectedItems[0].Message;
                     if (string.IsNullOrEmpty(msg)) { msg = m_sNoMsgText.Value; }
-                    question = string.Format(m_sDeleteMsgSingle.Value, msg);
+                    question = Session.IsRestrictedItem(m_ocxApptResponseGrid.SelectedItems[0]) ?
+                        m_sDeleteRestrictedMsg.Value :
+                        string.Format(m_sDeleteMsgSingle.Value, msg);
                 }
                 else
                 {
