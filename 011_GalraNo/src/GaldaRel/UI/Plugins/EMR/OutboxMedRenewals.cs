@@ -262,7 +262,9 @@ namespace GalraNo.GaldaRel.UI.Plugins.EMR
         {
             string msg;
 
-            if (m_ocxMedRenewalRequestGrid.SelectedItems.Count == 1)
+            if (m_ocxMedRenewalRequestGrid.SelectedItems.Count == 1 && this.Session.IsRestrictedItem(m_ocxMedRenewalRequestGrid.SelectedItems[0]))
+                msg = m_sDeleteRestrictedMsg.Value;
+            else if (m_ocxMedRenewalRequestGrid.SelectedItems.Count == 1)
                 msg = string.Format(m_sDeleteSingleMsg.Value,m_ocxMedRenewalRequestGrid.SelectedItems[0].PatientLastName,m_ocxMedRenewalRequestGrid.SelectedItems[0].PatientFirstName);
             else
                 msg = string.Format(m_sDeleteMultiMsg.Value,m_ocxMedRenewalRequestGrid.SelectedItems.Count.ToString());
