@@ -323,11 +323,31 @@ namespace GalraNo.GaldaRel.UI
                     }
                 }
 
-                // From here on, return values are ignored, so only an exception prevents Complete.
-                m_PaymentConfig.Save(cdb, CurrentUser);
-                m_PaymentConfig.Export(cdb, CurrentUser);
-                m_DefaultResponses.Save(cdb, CurrentUser);
-                m_GaldaRelSystem.Export(cdb, CurrentUser);
+                // The remaining steps also stop the whole save on a false result.
+                if (!m_PaymentConfig.Save(cdb, CurrentUser))
+                {
+                    // Cancel the operation.
+                    return;
+                }
+
+                if (!m_PaymentConfig.Export(cdb, CurrentUser))
+                {
+                    // Cancel the operation.
+                    return;
+                }
+
+                if (!m_DefaultResponses.Save(cdb, CurrentUser))
+                {
+                    // Cancel the operation.
+                    return;
+                }
+
+                if (!m_GaldaRelSystem.Export(cdb, CurrentUser))
+                {
+                    // Cancel the operation.
+                    return;
+                }
+
                 block.Complete();
             }
         }
