@@ -107,8 +107,8 @@ namespace GalraNo.GaldaRel.UI
 
         /// <summary>
         /// Gives the copy a fresh Id and points a cloned routing list at it. FindRoutingList
-        /// returns null when the source has none, and the Clone call then throws; CloneSubCategory
-        /// guards this case, this method does not.
+        /// returns null when the source has none, and an empty routing list is cloned instead,
+        /// as in CloneSubCategory.
         /// </summary>
         public OnlineIdentity CloneOnlineIdentity(OnlineIdentity item)
         {
@@ -116,6 +116,10 @@ namespace GalraNo.GaldaRel.UI
             OnlineIdentity ol = (OnlineIdentity)item.Clone();
             ol.Id = System.Guid.NewGuid().ToString();
             RoutingList rt = FindRoutingList(item);
+            if (rt == null)
+            {
+                rt = new RoutingList();
+            }
             rt = (RoutingList)rt.Clone();
             rt.OnlineIdentityId = ol.Id;
 
