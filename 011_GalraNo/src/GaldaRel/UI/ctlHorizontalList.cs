@@ -172,7 +172,10 @@ namespace GalraNo.GaldaRel.UI
 				}
 				set
 				{					
+					object oldValue = m_Items[index];
 					m_Items[index] = value;
+					this.OnItemRemoved(oldValue, index);
+					this.OnItemAdded(value, index);
 				}
 			}
 
@@ -368,7 +371,7 @@ namespace GalraNo.GaldaRel.UI
 			for (int i = 0 ; i < m_Items.Count ; i++)
 			{
 				// Items are joined with "; ", so "a", "b" and "c" show as "a; b; c". Semicolons
-				// inside an item's ToString would shift every item index found from the text.
+				// inside an item's ToString would shift the item start positions found from the text.
 				sb.Append(m_Items[i].ToString());
 				if (i != m_Items.Count - 1)
 				{
@@ -435,14 +438,17 @@ namespace GalraNo.GaldaRel.UI
 			string text = m_TextBox.Text;
 			int itemCount = 0;
 
-			// Counts the semicolons before the caret to get the item number. For "a; b; c" a caret
-			// at 4 sees the ';' at 1 and gives item 1. Position 0 is never tested.
-			for (int i = index - 1; i > 0 ; i --)
+			int end = 0;
+			// Adds up the item lengths and "; " separators before the caret to get the item number.
+			// For "a; b; c" a caret at 4 lies past the end of "a" at 1 and gives item 1.
+			for (; itemCount < m_Items.Count - 1; itemCount++)
 			{
-				if (text[i] == ';')
+				end += m_Items[itemCount].ToString().Length;
+				if (index <= end)
 				{
-					itemCount++;
+					break;
 				}
+				end += 2;
 			}	
 	
 			return itemCount;
