@@ -327,19 +327,27 @@ namespace GalraNo.GaldaRel.UI
         {
             m_lblPatientName.Text = String.Format("{0}, {1}", request.PatientLastName, request.PatientFirstName);
 
-            // A null phone leaves the label as it was, which can be the previous request's number
-            // or the empty text set in the constructor.
+            // A null phone clears the label, so no number of the previous request stays visible.
+            // The same holds for the date of birth.
             if (request.PatientHomePhone != null)
             {
                 m_lblHomePhone.Text = WinFormsUtility.FormatPhoneNumber(request.PatientHomePhone);
+            }
+            else
+            {
+                m_lblHomePhone.Text = string.Empty;
             }
 
             if (request.PatientWorkPhone != null)
             {
                 m_lblWorkPhone.Text = WinFormsUtility.FormatPhoneNumber(request.PatientWorkPhone);
             }
+            else
+            {
+                m_lblWorkPhone.Text = string.Empty;
+            }
             
-
+            this.m_lblDateOfBirth.Text = string.Empty;
             if (patient != null)
             {
                 if (patient.BirthDate != null)
@@ -388,7 +396,7 @@ namespace GalraNo.GaldaRel.UI
             }
 
             // The requested location is preferred. The approved one is the fallback. If neither is
-            // set, the label keeps its previous text.
+            // set, the label is cleared.
             if (!string.IsNullOrEmpty(request.RequestedLocationId))
             {
                 m_lblRequestedLocation.Text = m_Data.TranslateLocationId(request.RequestedLocationId);
@@ -397,10 +405,18 @@ namespace GalraNo.GaldaRel.UI
             {
                 m_lblRequestedLocation.Text = m_Data.TranslateLocationId(request.ApprovedLocationId);
             }
+            else
+            {
+                m_lblRequestedLocation.Text = string.Empty;
+            }
 
             if (request.ApprovedForDate != null)
             {
                 this.m_lblRequestedDateTime.Text = request.ApprovedForDate.Value.ToString();
+            }
+            else
+            {
+                this.m_lblRequestedDateTime.Text = string.Empty;
             }
 
             // A slot with no times and no days comes back empty and is shown as "not specified".
@@ -646,7 +662,14 @@ namespace GalraNo.GaldaRel.UI
 			
 			using (var c = new ClientDatabaseConnection())
 			{
-				m_Data.Fetch(c, appointmentId, Session.CurrentEnterprise.Id, Session.CurrentPractice.Id);
+				if (m_ShowDeleted)
+				{
+					m_Data.FetchDeleted(c, appointmentId, Session.CurrentEnterprise.Id, Session.CurrentPractice.Id);
+				}
+				else
+				{
+					m_Data.Fetch(c, appointmentId, Session.CurrentEnterprise.Id, Session.CurrentPractice.Id);
+				}
 			}	
 
 			m_tmrNextLoaded.Start();
@@ -891,12 +914,12 @@ namespace GalraNo.GaldaRel.UI
 		}
 		
 		/// <summary>
-		/// Sorts the collection in place by ascending timestamp and returns the first entry from
+		/// Sorts the collection in place by descending timestamp and returns the first entry from
 		/// the given originator, or null when there is none. Callers see the collection reordered.
 		/// </summary>
 		private GaldaRelAppointmentResponse GetLatestResponse(GaldaRelAppointmentResponseCollection collection, string from)
 		{
-			collection.SortByResponseTimeStamp(ListSortDirection.Ascending);
+			collection.SortByResponseTimeStamp(ListSortDirection.Descending);
 			
 			int i = 0;
 			
@@ -1185,7 +1208,7 @@ namespace GalraNo.GaldaRel.UI
             using (var f = this.Factory.CreateInstance<frmForwardItem>())
             {
                 f.Icon = this.Icon;
-                f.ItemDescription = string.Format(m_sAppointmentRequestFrom.Value, m_Data.Patient.BuildNameString());
+                f.ItemDescription = string.Format(m_sAppointmentRequestFrom.Value, (m_Data.Patient != null) ? m_Data.Patient.BuildNameString() : String.Format("{0}, {1}", m_Data.Request.PatientLastName, m_Data.Request.PatientFirstName));
                 f.ItemId = m_Data.Request.Id;
                 f.Thread = m_Data.Request.Notes;
 
