@@ -412,14 +412,19 @@ namespace GalraNo.GaldaRel.UI
         {
             m_lblPatientName.Text = string.Format("{0}, {1}", request.PatientLastName, request.PatientFirstName);
 
-            // When the phone is null, the label keeps whatever text it had before, so a value from
-            // the previously shown request can stay visible. The same holds for the date of birth.
+            // When the phone is null, the label is cleared, so no value from the previously shown
+            // request stays visible. The same holds for the date of birth.
             if (request.PatientHomePhone != null)
                 m_lblHomePhone.Text = WinFormsUtility.FormatPhoneNumber(request.PatientHomePhone);
+            else
+                m_lblHomePhone.Text = string.Empty;
 
             if (request.PatientWorkPhone != null)
                 m_lblWorkPhone.Text = WinFormsUtility.FormatPhoneNumber(request.PatientWorkPhone);
+            else
+                m_lblWorkPhone.Text = string.Empty;
 
+            m_lblDateOfBirth.Text = string.Empty;
             //Make sure the patient POCO is present
             if (patient != null)
             {
@@ -446,10 +451,14 @@ namespace GalraNo.GaldaRel.UI
                 m_lblRequestedLocation.Text = m_Data.TranslateLocationId(request.RequestedLocationId); 
             else if (!string.IsNullOrEmpty(request.ApprovedLocationId))
                 m_lblRequestedLocation.Text = m_Data.TranslateLocationId(request.ApprovedLocationId);
+            else
+                m_lblRequestedLocation.Text = string.Empty;
 
             //Requested and approved dates
             if (request.ApprovedForDate != null)
                 m_lblRequestedDateTime.Text = request.ApprovedForDate.Value.ToString();
+            else
+                m_lblRequestedDateTime.Text = string.Empty;
 
             // Build the times and dates description
             string s1, s2;
@@ -648,8 +657,8 @@ namespace GalraNo.GaldaRel.UI
 
                 m_btnNext.Enabled = m_AppointmentQueue.Count > 0;
 
-                // The deleted and non-deleted fetches are chosen by ShowDeleted. Previous always
-                // uses the non-deleted fetch.
+                // The deleted and non-deleted fetches are chosen by ShowDeleted. Previous makes
+                // the same choice.
                 using (ClientDatabaseConnection ctx = new ClientDatabaseConnection())
                 {
                     if (ShowDeleted)
@@ -688,7 +697,10 @@ namespace GalraNo.GaldaRel.UI
             //Load the item
             using (ClientDatabaseConnection ctx = new ClientDatabaseConnection())
             {
-                m_Data.Fetch(ctx, id, this.Session.CurrentEnterprise.Id, this.Session.CurrentPractice.Id);
+                if (ShowDeleted)
+                    m_Data.FetchDeleted(ctx, id, this.Session.CurrentEnterprise.Id, this.Session.CurrentPractice.Id);
+                else
+                    m_Data.Fetch(ctx, id, this.Session.CurrentEnterprise.Id, this.Session.CurrentPractice.Id);
             }
 
             m_tmrNextLoaded.Start();
@@ -953,11 +965,11 @@ namespace GalraNo.GaldaRel.UI
         private GaldaRelAppointmentResponse GetLatestResponse(GaldaRelAppointmentResponseCollection collection, string from)
         {
             // The sort is done in place, so the caller's collection is left in timestamp order.
-            collection.SortByResponseTimeStamp(ListSortDirection.Ascending);
+            collection.SortByResponseTimeStamp(ListSortDirection.Descending);
             int i = 0;
             // The empty loop body is deliberate. The loop stops at the first entry whose
-            // originator is from, after the entries are sorted oldest first. So this gives the
-            // earliest match from that originator, not the latest. The comparison is exact and
+            // originator is from, after the entries are sorted newest first. So this gives the
+            // latest match from that originator. The comparison is exact and
             // case-sensitive.
             for (; i < collection.Count && collection[i].Originator != from; ++i) ;
             if (i < collection.Count && collection[i].Originator == from)
@@ -1119,9 +1131,7 @@ namespace GalraNo.GaldaRel.UI
                     return;
 
                 dlg.Icon = this.Icon;
-                // This line assumes m_Data.Patient is non-null, unlike the chart and task
-                // handlers, which check it first.
-                dlg.ItemDescription = string.Format(m_sAppointmentRequestFrom.Value, this.m_Data.Patient.BuildNameString());
+                dlg.ItemDescription = string.Format(m_sAppointmentRequestFrom.Value, (this.m_Data.Patient != null) ? this.m_Data.Patient.BuildNameString() : string.Format("{0}, {1}", this.m_Data.Request.PatientLastName, this.m_Data.Request.PatientFirstName));
                 dlg.ItemId = this.m_Data.Request.Id;
                 dlg.Thread = this.m_Data.Request.Notes;
                 if (dlg.ShowFormModal() == DialogResult.OK)
