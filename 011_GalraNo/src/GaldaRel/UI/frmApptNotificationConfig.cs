@@ -708,14 +708,23 @@ namespace GalraNo.GaldaRel.UI
 
             if (SelectedEventItem == null)
             {
-                comboBoxEmailTemplate.SelectedIndex = 0;
+                if (comboBoxEmailTemplate.Items.Count > 0)
+                {
+                    comboBoxEmailTemplate.SelectedIndex = 0;
+                }
                 return;
             }
 
            // FirstOrDefault returns null if the selected event is not in t_EPMEventsMain, and the
            // next line would then throw.
            var AvailEvent = t_EPMEventsMain.Where(qq => qq.event_id == SelectedEventItem.event_id).FirstOrDefault();
-           AvailEvent.email_template_id = comboBoxEmailTemplate.SelectedValue.ToString();
+           var newTemplateId = comboBoxEmailTemplate.SelectedValue.ToString();
+           if (AvailEvent.email_template_id != newTemplateId)
+           {
+               AvailEvent.email_template_id = newTemplateId;
+               isDirty = true;
+               SetDirty();
+           }
         }
 
         private void SelectEventTemplate()
@@ -921,7 +930,7 @@ namespace GalraNo.GaldaRel.UI
 
         #region popup events
         /// <summary>
-        /// Index 0 is set once more after the loop. On an empty list that call throws.
+        /// Index 0 is set once more after the loop when the list has items.
         /// </summary>
         private void SetSelectedListBoxEvent(bool IsSelected)
         {
@@ -929,7 +938,10 @@ namespace GalraNo.GaldaRel.UI
             {
                 listBoxEvents.SetSelected(i, IsSelected);
             }
-            listBoxEvents.SetSelected(0, IsSelected);
+            if (listBoxEvents.Items.Count > 0)
+            {
+                listBoxEvents.SetSelected(0, IsSelected);
+            }
         }
         #endregion
 
