@@ -33,7 +33,7 @@ namespace GalraNo.GaldaRel.UI
         public frmAptRoutingValidationErrors(ValidationErrorsCollection errors)
         {
             InitializeComponent();
-           
+            m_ocxValidationErrors.Errors = errors;
         }
 
         /// <summary>
