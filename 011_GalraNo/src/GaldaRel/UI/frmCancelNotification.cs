@@ -684,9 +684,18 @@ namespace GalraNo.GaldaRel.UI
 
             using (ClientDatabaseConnection cdc = new ClientDatabaseConnection())
             {
-                m_Data.Fetch(cdc, requestId,
-                    Session.CurrentEnterprise.Id,
-                    Session.CurrentPractice.Id);
+                if (m_ShowDeleted)
+                {
+                    m_Data.FetchDeleted(cdc, requestId,
+                        Session.CurrentEnterprise.Id,
+                        Session.CurrentPractice.Id);
+                }
+                else
+                {
+                    m_Data.Fetch(cdc, requestId,
+                        Session.CurrentEnterprise.Id,
+                        Session.CurrentPractice.Id);
+                }
             }
 
             m_tmrNextLoaded.Start();
@@ -922,14 +931,14 @@ namespace GalraNo.GaldaRel.UI
         }
 
         /// <summary>
-        /// Returns the first response from the given originator, with the
+        /// Returns the newest response from the given originator, with the
         /// responses sorted by their timestamp.
         /// </summary>
         private GaldaRelAppointmentResponse GetLatestResponse(GaldaRelAppointmentResponseCollection collection, string from)
         {
-            // Sorts ascending by timestamp and returns the first entry from the given originator
+            // Sorts descending by timestamp and returns the first entry from the given originator
             // in that order, or null when none match.
-            collection.SortByResponseTimeStamp(ListSortDirection.Ascending);
+            collection.SortByResponseTimeStamp(ListSortDirection.Descending);
             for (int i = 0; i < collection.Count; i++)
             {
                 if (collection[i].Originator == from)
@@ -1160,9 +1169,9 @@ namespace GalraNo.GaldaRel.UI
             using (frmForwardItem ffi = Factory.CreateInstance<frmForwardItem>())
             {
                 ffi.Icon = Icon;
-                // Needs m_Data.Patient to be set, since the item description is built from the
-                // patient's name.
-                ffi.ItemDescription = string.Format(m_sAppointmentRequestFrom.Value, m_Data.Patient.BuildNameString());
+                // The item description is built from the patient's name, or from the name on the
+                // request when no patient is matched.
+                ffi.ItemDescription = string.Format(m_sAppointmentRequestFrom.Value, m_Data.Patient != null ? m_Data.Patient.BuildNameString() : string.Format("{0}, {1}", (string)m_Data.Request.PatientLastName, (string)m_Data.Request.PatientFirstName));
                 ffi.ItemId = m_Data.Request.Id;
                 ffi.Thread = m_Data.Request.Notes;
 
