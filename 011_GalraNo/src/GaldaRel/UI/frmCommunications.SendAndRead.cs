@@ -41,7 +41,7 @@ namespace GalraNo.GaldaRel.UI
 					break;
 			}
 			// check any file attachments  for patient 
-			if (m_Message.ToList.Count > 1 && hasFileAttachment())
+			if ((m_Message.ToList.Count > 1 || FindPatientInDelList() != null) && hasFileAttachment())
 			{
 				DialogResult dr = MessageBox.Show("You have attached documents from external sources which may contain personal information.\r\nAre you sure you want to send these documents to the patients?.",
 					"Patient Document Attached",
@@ -175,9 +175,9 @@ namespace GalraNo.GaldaRel.UI
 		private void Send(bool addToChart)
 		{
 			string provEncPID = string.Empty;
-			FormToMessage();
 			try
 			{
+				FormToMessage();
 				using (ClientDatabaseConnection cdb = new ClientDatabaseConnection())
 				{                    
 					foreach (DeliveryAddress delivery in m_Message.ToList)
@@ -423,7 +423,7 @@ namespace GalraNo.GaldaRel.UI
                 {
                     m_Message.UnreadNotificationRequested = true;
                     // Throws if IntervalHours is not a whole number; the exception leaves
-                    // FormToMessage before Send's try block, so no catch in Send handles it.
+                    // FormToMessage and is handled by the catch blocks in Send.
                     m_Message.UnreadNotificationInterval = Convert.ToInt32(IntervalHours);
                     // The chosen interval is saved as the user's default; MessageToForm reads it
                     // back when a message has no interval of its own.
