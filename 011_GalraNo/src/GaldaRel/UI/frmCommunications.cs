@@ -321,7 +321,10 @@ namespace GalraNo.GaldaRel.UI
                 {
 				GaldaRelEvents.MailMessageDraftSaved.Raise(this, new MailMessageEventArgs(m_Message));
                 }
+                else
+                {
 				GaldaRelEvents.MailMessageScheduledSaved.Raise(this, new MailMessageEventArgs(m_Message));
+                }
 			}
 			catch (ObjectNotFoundException ex)
 			{
