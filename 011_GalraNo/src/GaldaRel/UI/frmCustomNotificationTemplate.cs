@@ -396,9 +396,9 @@ namespace GalraNo.GaldaRel.UI
                     }
                 }
 
-                // With more than one entry selected nothing is marked. The single selected entry
+                // Unless exactly one entry is selected nothing is marked. The single selected entry
                 // is the one passed on.
-                if (lstTemplate.SelectedItems.Count > 1)
+                if (lstTemplate.SelectedItems.Count != 1)
                 {
                     return;
                 }
@@ -562,7 +562,7 @@ namespace GalraNo.GaldaRel.UI
                     // The second menu uses a different name prefix so the two items for the same
                     // template do not share a Name.
                     mnuFromTemplate.Name = string.Format("mnuFromTemplate{0}", T.Name);
-                    mnuFromTemplate.Text = string.Format(T.Name);
+                    mnuFromTemplate.Text = T.Name;
                     mnuFromTemplate.Tag = T;
                     mnuFromTemplate.Image = Resources.imgUser_16x16;
                     mnuFromTemplate.ImageTransparentColor = Color.Magenta;
@@ -579,7 +579,7 @@ namespace GalraNo.GaldaRel.UI
                     // File New..From Template
                     ToolStripMenuItem mnu2FromTemplate = new ToolStripMenuItem();
                     mnu2FromTemplate.Name = string.Format("mnuFromTemplate1{0}", T.Name);
-                    mnu2FromTemplate.Text = string.Format(T.Name);
+                    mnu2FromTemplate.Text = T.Name;
                     mnu2FromTemplate.Tag = T;
                     mnu2FromTemplate.Image = Resources.imgUser_16x16;
                     mnu2FromTemplate.ImageTransparentColor = Color.Magenta;
