@@ -32,7 +32,7 @@ namespace GalraNo.GaldaRel.UI
       }
 
       private List<string> m_EmptyTemplates;
-      private SelectedActions m_SelectedAction;
+      private SelectedActions m_SelectedAction = SelectedActions.Cancel;
 
       /// <summary>
       /// Default constructor
@@ -95,7 +95,7 @@ namespace GalraNo.GaldaRel.UI
       /// </summary>
       public SelectedActions SelectedAction
       {
-         // This defaults to PublishAsIs, the first enum value. Closing the form without a button,
+         // This defaults to Cancel. Closing the form without a button,
          // for example with Escape, still goes through the Cancel button, because it is the
          // CancelButton.
          get
