@@ -42,9 +42,9 @@ namespace GalraNo.GaldaRel.UI
                 try
                 {
                     this.m_RTF.Text = m_NewComment.Text;
-                    // Keeps the caret inside the text. Math.Max stops an empty comment from giving
-                    // a position of -1.
-                    this.m_RTF.SelectionStart = Math.Max(0, this.m_RTF.TextLength - 1);
+                    // Places the caret after the last character, so further typing is appended to
+                    // the comment.
+                    this.m_RTF.SelectionStart = this.m_RTF.TextLength;
                 }
                 finally
                 {
