@@ -68,8 +68,9 @@ namespace GalraNo.GaldaRel.UI
         }
 
         /// <summary>
-        /// Returns true only when the user picks Cancel on the prompt. Picking Yes saves first and
-        /// then allows the close. Picking No throws the edits away.
+        /// Returns true when the user picks Cancel on the prompt, or picks Yes and the save fails.
+        /// Picking Yes saves first and allows the close only when the save succeeds. Picking No
+        /// throws the edits away.
         /// </summary>
         private bool CancelForUnsavedChanges()
         {
@@ -81,7 +82,10 @@ namespace GalraNo.GaldaRel.UI
                     return true;
 
                 if (result == DialogResult.Yes)
+                {
                     btnSave_Click(this, null);
+                    return m_ChangesFlag;
+                }
             }
 
             return false;
@@ -90,7 +94,7 @@ namespace GalraNo.GaldaRel.UI
         private void frmIMH_FormClosing(object sender, FormClosingEventArgs e)
         {
             // If Save fails during the close prompt, the handler reports the error and the form
-            // still closes.
+            // stays open.
             e.Cancel = CancelForUnsavedChanges();
         }
 
@@ -127,13 +131,12 @@ namespace GalraNo.GaldaRel.UI
                         {
                             complaints.Export(dbConnection, this.Session.CurrentUser);
                             mainTransaction.Complete();
+
+                            // The flag is cleared only once Complete has been called.
+                            m_ChangesFlag = false;
                         }
                     }
                 }
-
-                // This is reached whenever the using blocks exit without throwing, even when Save
-                // returned false and Complete was never called.
-                m_ChangesFlag = false;
             }
             catch (Exception exc)
             {
