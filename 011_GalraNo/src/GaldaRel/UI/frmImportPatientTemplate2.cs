@@ -709,7 +709,16 @@ namespace GalraNo.GaldaRel.UI
                                 // The encounter is resolved once, at the first approved template,
                                 // and reused for every later row. When the combo is disabled (all
                                 // forms demographic, or an encounter already recorded), no new
-                                // encounter is created here and the value stays null.
+                                // encounter is created here. A recorded encounter is loaded and
+                                // reused, otherwise the value stays null.
+                                if (!m_cboEncounter.Enabled && encounter == null && !string.IsNullOrEmpty(m_Assignment.EncounterId))
+                                {
+                                    PatientEncounterCollection recordedEncounters = new PatientEncounterCollection(dataBase, m_Assignment.EncounterId);
+                                    if (recordedEncounters.Count > 0)
+                                    {
+                                        encounter = recordedEncounters[0];
+                                    }
+                                }
                                 if (m_cboEncounter.Enabled && encounter == null)
                                 {
                                     encounter = ((EncounterComboItem)m_cboEncounter.SelectedItem).Encounter;
@@ -872,7 +881,8 @@ namespace GalraNo.GaldaRel.UI
                 {
                     foreach (ListViewItem item in m_lvTemplatesInSet.Items)
                     {
-                        if (((ListViewItemData)item.Tag).Type == ListViewItemTypes.Template)
+                        if (((ListViewItemData)item.Tag).Type == ListViewItemTypes.Template &&
+                            ((ListViewItemData)item.Tag).State != MemberTemplateApprovalState.Imported)
                         {
                             if (sender == m_btnAcceptAll)
                             {
