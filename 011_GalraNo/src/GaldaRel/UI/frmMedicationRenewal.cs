@@ -382,11 +382,12 @@ namespace GalraNo.GaldaRel.UI
                 //Read only mode
                 if (this.m_ReadOnlyMode)
                 {
-                    // Read-only mode disables input and the Actions menu. The toolbar buttons are
-                    // left as they are.
+                    // Read-only mode disables input, replying and the Actions menu. The other
+                    // toolbar buttons are left as they are.
                     this.m_txtPatientsRequest.Enabled = false;
                     this.m_chkAddToChart.Enabled = false;
-                    this.m_btnCancel.Enabled = false;
+                    this.m_btnRespond.Enabled = false;
+                    this.m_btnSend.Enabled = false;
                     this.m_mnuActions.Enabled = false;
                 }
             }
