@@ -672,14 +672,15 @@ namespace GalraNo.GaldaRel.UI
             }
 
             m_lblRightHeader.Text = String.Format(GalraNo.GaldaRel.UI.Properties.Resources.frmPractices_m_lblRightHeader_Practice_Text, m_Model.CurrentPractice.Name);
-            // DataChanged is never attached to the email editor here, so its edits do not mark the
-            // form dirty through Multiple_DataChanged.
+            // DataChanged is attached to the email editor below, so its edits mark the form dirty
+            // through Multiple_DataChanged.
             m_ocxEmailTemplateEditor.WebText = (GaldaRelPracticeWebText)((TreeNodeData)m_Tree.SelectedNode.Tag).SelectedObject;
             // The editor's own Save and Publish buttons are hidden, so changes are stored only
             // through this form's Save.
             m_ocxEmailTemplateEditor.SaveButtonVisible = false;
             m_ocxEmailTemplateEditor.PublishButtonVisible = false;
             m_pnlRightFill.Controls.Add(m_ocxEmailTemplateEditor);
+            m_ocxEmailTemplateEditor.DataChanged += Multiple_DataChanged;
         }
 
         /// <summary>
@@ -728,10 +729,11 @@ namespace GalraNo.GaldaRel.UI
             }            
             if (wasChanged)
             {                
+                TreeNode responsesParent = m_ResponsesNode.Parent;
                 m_Tree.Nodes.Remove(m_ResponsesNode);
-                // The new responses node is added under the first top-level node, and
+                // The new responses node is added under the same parent as the old one, and
                 // m_ResponsesNode now points to it.
-                LoadDefaultResponseNodes(m_Tree.Nodes[0]);
+                LoadDefaultResponseNodes(responsesParent);
                 m_ResponsesNode.ExpandAll();
                 // The node is first searched for directly under the new category node. If that
                 // category key is not found, every first-level group and every direct child is
@@ -892,6 +894,8 @@ namespace GalraNo.GaldaRel.UI
             }
 
             RenameItem(e.Node, e.Label);
+            if (e.Node.Tag is string)
+                e.Node.Tag = e.Label;
             // Label editing is switched off again so that only a click on the already-selected
             // node, or the Rename command, can start the next edit.
             m_Tree.LabelEdit = false;
@@ -1233,7 +1237,7 @@ namespace GalraNo.GaldaRel.UI
             string newPhraseName = GetNewDfltResponseName(category, m_caseInsensitiveFlag);
             SaveDefaultResponse(category, newPhraseName, "<Type Response Here>");
             selectedNode = m_Tree.SelectedNode;
-            if ((selectedNode != null || selectedNode.Tag != null))
+            if ((selectedNode != null && selectedNode.Tag != null))
             {
                 // Starts an in-place rename of the new node so the user can type its real name
                 // straight away.
