@@ -177,9 +177,13 @@ namespace GalraNo.GaldaRel.UI
 				{
 					case UnsavedChangesOptions.SaveAndClose:
 						// The form is disabled while saving, and Save(false) leaves it that way.
-						// If the save fails, the close is cancelled.
+						// If the save fails, the close is cancelled and the form is enabled again.
 						Enabled = false;
 						e.Cancel = !Save(false);
+						if (e.Cancel)
+						{
+							Enabled = true;
+						}
 						break;
 					case UnsavedChangesOptions.DiscardChangesAndClose:
 						e.Cancel = false;
