@@ -183,12 +183,15 @@ namespace GalraNo.GaldaRel.UI
 
             {
                 // Set the Form's header with the Patient's name.
+                if (this.Patient != null)
+                {
                 System.Text.StringBuilder sbName = new System.Text.StringBuilder();
                 sbName.AppendFormat("{0} {1}{2}",
                     this.Patient.FirstName,
                     string.IsNullOrEmpty(this.Patient.MiddleName) ? string.Empty : this.Patient.MiddleName + ". ",
                     this.Patient.LastName);
                 this.Text = "Send documents to " + sbName.ToString();
+                }
 
                 this.m_Model = new ModelSelectExternalUserDocuments(this);
                 this.m_ICSManager = new ICSImageManager(this.Session);
