@@ -118,7 +118,7 @@ namespace GalraNo.GaldaRel.UI
         public static bool HasFullAccessGrant(NGWebGrantsCollection coll)
         {
             Predicate<NGWebGrant> findPredicat = delegate(NGWebGrant cmpData)
-            { return UtilityFunctions.GuidCompare(cmpData.SecurableID, "2704CE84-C8A7-42E8-9E59-88391CFB9795"); };
+            { return UtilityFunctions.GuidCompare(cmpData.SecurableID, "2704CE84-C8A7-42E8-9E59-88391CFB9795") && !cmpData.IsDeleted; };
 
             if (coll == null)
             {
@@ -274,6 +274,7 @@ namespace GalraNo.GaldaRel.UI
                             m_ExpDate,
                             null,
                             NGWebGrant.StatusType.Pending);
+                        newGrant.IsDeleted = fullAccessFlag;
                         m_Grants.Add(newGrant);
                     }
                 }
@@ -727,6 +728,10 @@ namespace GalraNo.GaldaRel.UI
             int colIndex = e.ColumnIndex;
             DataGridViewRow row = m_grdAccountAccess.Rows[e.RowIndex];
             if (row == null)
+            {
+                return;
+            }
+            if (colIndex < (int)enumCellsIndexes.enRead)
             {
                 return;
             }
