@@ -1440,10 +1440,10 @@ namespace GalraNo.GaldaRel.UI
                                 child.NodeObjectId = group.Id;
                                 child.NodeType = GaldaRelRoutingNodeTypes.SecurityGroup;
                                 child.NxPracticeId = Session.CurrentPractice.Id;
-                                // New members are linked to SelectedItem, which is the same node
-                                // as current only when a non-member node is selected.
-                                child.Parent = SelectedItem;
-                                child.ParentId = SelectedItem.Id; 
+                                // New members are linked to current, the node that holds the
+                                // member list.
+                                child.Parent = current;
+                                child.ParentId = current.Id; 
                                 current.ChildNodes.Add(child);
                             }
                         }
@@ -1473,8 +1473,8 @@ namespace GalraNo.GaldaRel.UI
                                 child.NodeObjectId = group.Id;
                                 child.NodeType = GaldaRelRoutingNodeTypes.TaskGroup;
                                 child.NxPracticeId = Session.CurrentPractice.Id;
-                                child.Parent = SelectedItem;
-                                child.ParentId = SelectedItem.Id; 
+                                child.Parent = current;
+                                child.ParentId = current.Id; 
                                 current.ChildNodes.Add(child);
                             }
                         }
@@ -1510,8 +1510,8 @@ namespace GalraNo.GaldaRel.UI
                                 child.NodeObjectId = user.Id;
                                 child.NodeType = GaldaRelRoutingNodeTypes.User;
                                 child.NxPracticeId = Session.CurrentPractice.Id;
-                                child.Parent = SelectedItem;
-                                child.ParentId = SelectedItem.Id;
+                                child.Parent = current;
+                                child.ParentId = current.Id;
                                 current.ChildNodes.Add(child);
                             }
                         }
@@ -1775,7 +1775,7 @@ namespace GalraNo.GaldaRel.UI
             set
             {
                 // support making the control renter design mode and removing its member
-                if (m_ListMembers != null && !this.DesignMode)
+                if (!this.DesignMode)
                 {
                     this.ListMembersEvents = false;
                 }
@@ -1856,7 +1856,7 @@ namespace GalraNo.GaldaRel.UI
                         // hook up the event
                         m_ListMembers.SelectionChange += new EventHandler(m_ListMembers_SelectionChange);
                     }
-                    else
+                    else if (this.m_ListMembers != null)
                     {
                         // unhook the event
                         m_ListMembers.SelectionChange -= new EventHandler(m_ListMembers_SelectionChange);
