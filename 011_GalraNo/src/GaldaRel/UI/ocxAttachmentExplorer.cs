@@ -275,14 +275,17 @@ namespace GalraNo.GaldaRel.UI
 
 		private void ocxSelectUserDocuments1_onICSImageSelected( GalraNo.GaldaRel.Documents.IICSImage img )
 		{
-			// Raised with no null check, so a selection throws if no handler is subscribed to
-			// OnICSImageSelected.
-			OnICSImageSelected( img );
+			// Raised only when a handler is subscribed to OnICSImageSelected.
+			evtOnICSImageSelected handler = OnICSImageSelected;
+			if ( handler != null )
+				handler( img );
 		}
 
         private void SelectUserDocuments_OnDocumentedSelected(NGWebObject doc)
 		{
-			OnDocumentedSelected( doc );
+			evtOnDocumentSelected handler = OnDocumentedSelected;
+			if ( handler != null )
+				handler( doc );
 		}
 		#endregion
 
