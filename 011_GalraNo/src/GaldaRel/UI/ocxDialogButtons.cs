@@ -238,7 +238,7 @@ namespace GalraNo.GaldaRel.UI
 			// m_btnClose
 			// 
 			resources.ApplyResources( this.m_btnClose, "m_btnClose" );
-			this.m_btnClose.DialogResult = DialogResult.Yes;
+			this.m_btnClose.DialogResult = DialogResult.Abort;
 			this.m_btnClose.Font = Settings.Default.Std_Button_Font;
 			this.m_btnClose.MinimumSize = new Size( 75, 26 );
 			this.m_btnClose.Name = "m_btnClose";
@@ -264,7 +264,7 @@ namespace GalraNo.GaldaRel.UI
 			// m_btnNo
 			// 
 			resources.ApplyResources( this.m_btnNo, "m_btnNo" );
-			this.m_btnNo.DialogResult = DialogResult.Yes;
+			this.m_btnNo.DialogResult = DialogResult.No;
 			this.m_btnNo.Font = Settings.Default.Std_Button_Font;
 			this.m_btnNo.Name = "m_btnNo";
 			this.m_btnNo.UseVisualStyleBackColor = true;
