@@ -461,6 +461,7 @@ namespace GalraNo.GaldaRel.UI
 						}
 					}
 					m_txtText.Text = GalraNo.Util.ReflectionUtility.ReadFieldOrProperty<string>(cbItem.Instance, cbItem.PropertyName);
+					m_LastComboIndex = m_cboDisclaimersAndMsgs.Items.IndexOf(cbItem);
 					if (cboDefaultChartSelection.Items.Count == 0)
 					{
 						foreach (GalraNo.GaldaRel.Practice.DefaultChartOption defaultChartPerference in UtilityFunctions.EnumToList<GalraNo.GaldaRel.Practice.DefaultChartOption>())
@@ -552,13 +553,14 @@ namespace GalraNo.GaldaRel.UI
 							row.Cells[m_colEnabled.Index].Value = null;
 
 					}
-					// This assumes the list never shrinks between rebuilds, since selIndex is the
-					// old row index. The buttons are set as if the selection were at the top.
+					// selIndex is the old row index, so it is limited to the last row when the
+					// list has shrunk. The buttons follow the selected position.
 					if (m_grdWebModules.Rows.Count > 0)
 					{
+						if (selIndex >= m_grdWebModules.Rows.Count) selIndex = m_grdWebModules.Rows.Count - 1;
 						m_grdWebModules.Rows[selIndex].Selected = true;
-						m_btnMoveDown.Enabled = true;
-						m_btnMoveUp.Enabled = false;
+						m_btnMoveDown.Enabled = (selIndex < m_grdWebModules.Rows.Count - 1);
+						m_btnMoveUp.Enabled = (selIndex > 0);
 					}
 				}
 			}
