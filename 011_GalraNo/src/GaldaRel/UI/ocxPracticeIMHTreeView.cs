@@ -65,8 +65,12 @@ namespace GalraNo.GaldaRel.UI
                 return;
 		    if(notSync==true)
 		    {
+			    m_DataLoader.FetchData -=
+					    new FetchDataEventHandler(m_DataLoader_FetchData);
 			    m_DataLoader.FetchData +=
 					    new FetchDataEventHandler(m_DataLoader_FetchData);
+			    m_DataLoader.PopulateControls -=
+					    new PopulateControlsEventHandler(m_DataLoader_PopulateControls);
 			    m_DataLoader.PopulateControls +=
 					    new PopulateControlsEventHandler(m_DataLoader_PopulateControls);
 			    m_DataLoader.StartPopulate();
@@ -77,6 +81,7 @@ namespace GalraNo.GaldaRel.UI
 			    PopulateTreeView();
 			    OnDataLoaded();			
 		    }
+            this.tvwIMH.DoubleClick -= new EventHandler(tvwIMH_DoubleClick);
             this.tvwIMH.DoubleClick += new EventHandler(tvwIMH_DoubleClick);
 	    }
 
@@ -380,9 +385,9 @@ namespace GalraNo.GaldaRel.UI
                         case Modes.Practice:
                             m_PracticeComplaintCollection = new NGWebIMHPracticeComplaintCollection(conn, Session.CurrentPractice.Id);
                             // The practice list is copied into m_SourceCollection, so one tree
-                            // builder serves all three modes. An existing source collection is
-                            // reused, not replaced.
-                            if (m_SourceCollection == null)
+                            // builder serves all three modes. An empty source collection is
+                            // reused; otherwise a new one replaces it.
+                            if (m_SourceCollection == null || m_SourceCollection.Count > 0)
                                 m_SourceCollection = new NGWebIMHComplaintsCollection();
                             ConvertPracticeCollectionToComplaintCollection();
                             break;
@@ -440,6 +445,8 @@ namespace GalraNo.GaldaRel.UI
             if (DesignMode)
                 return;
             tvwIMH.Nodes.Clear();
+            if (m_CheckedItms != null)
+                m_CheckedItms.Clear();
             try
             {
                 // An empty source leaves the tree cleared. The finally block still runs and
@@ -571,7 +578,7 @@ namespace GalraNo.GaldaRel.UI
                     tvwIMH.SelectedNode = tvwIMH.Nodes[0];
                     this.ImageDrag_DragShowNoLock(true);
                 }
-                else if (this.IsValidDropTarget(data, hitTest.Node))
+                else if (data != null && this.IsValidDropTarget(data, hitTest.Node))
                 {
                     this.ImageDrag_DragShowNoLock(false);
                     tvwIMH.SelectedNode = hitTest.Node;
@@ -878,7 +885,7 @@ namespace GalraNo.GaldaRel.UI
             this.Controls.Add(this.tvwIMH);
             this.Name = "ocxPracticeIMHTreeView";
             this.Size = new Size(213, 171);
-            this.DragEnter += new DragEventHandler(this.tvwIMH_DragDrop);
+            this.DragEnter += new DragEventHandler(this.tvwIMH_DragEnter);
             this.ResumeLayout(false);
         }
 
