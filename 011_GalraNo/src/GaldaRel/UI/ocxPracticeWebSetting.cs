@@ -121,7 +121,11 @@ namespace GalraNo.GaldaRel.UI
 					m_txtDescription.Text = m_BrilelixWebSetting.Description;
 					if (m_BrilelixWebSetting.URL != null)
                         m_txtUrl.Text = m_BrilelixWebSetting.URL.ToString();
-					Enabled = m_chkEnableModule.Checked;
+					else
+						m_txtUrl.Text = string.Empty;
+					Enabled = true;
+					m_txtDescription.Enabled = m_chkEnableModule.Checked;
+					m_txtUrl.Enabled = m_chkEnableModule.Checked;
 				}
 			}
 		}
@@ -160,7 +164,10 @@ namespace GalraNo.GaldaRel.UI
 		private void m_chkEnableModule_CheckedChanged(object sender, EventArgs e) {
 			if (DesignMode) return;
 
-			Enabled = m_chkEnableModule.Checked;
+			m_txtDescription.Enabled = m_chkEnableModule.Checked;
+			m_txtUrl.Enabled = m_chkEnableModule.Checked;
+			if (m_BrilelixWebSetting != null && m_BrilelixWebSetting.Enabled != m_chkEnableModule.Checked)
+				DoCmd( new GalraNo.NextMD.PropertySetCmd( m_BrilelixWebSetting, "Enabled", m_chkEnableModule.Checked));
 			OnDataChanged();
 		}
 		#endregion
