@@ -255,6 +255,7 @@ namespace GalraNo.GaldaRel.UI
             item = m_lvTemplates.FindItemWithText(selectedSet.Name);
             if (item != null)
             {
+                m_lvTemplates.SelectedItems.Clear();
                 item.Selected = true;
             }
         }
@@ -475,6 +476,14 @@ namespace GalraNo.GaldaRel.UI
                     // mark this guy for deletion
                     //
                     m_CurrentTemplate.IsDeleted = true;
+                    foreach (ListViewItem selItem in m_lvTemplates.SelectedItems)
+                    {
+                        GaldaRelTemplateSet selSet = (GaldaRelTemplateSet)selItem.Tag;
+                        if (selSet != null)
+                        {
+                            selSet.IsDeleted = true;
+                        }
+                    }
 
                     RefreshData();
                     OnAfterSelectionChange();
@@ -501,6 +510,10 @@ namespace GalraNo.GaldaRel.UI
             foreach (GaldaRelTemplateSet set in m_Templates)
             {
                 newAssignment = null;
+                if (set.IsDeleted == true)
+                {
+                    continue;
+                }
                 if (sendDefaultOnly == true)
                 {
                     if (set.Default == true)
