@@ -356,6 +356,7 @@ namespace GalraNo.GaldaRel.UI
             if(eventArgs.IsLargeDataset == true) 
             {
                 this.m_lblTooMuchData.Visible = true;
+                this.Tree.BeforeCheck += new TreeViewCancelEventHandler(Tree_BeforeCheck);
                 return;
             }
 
@@ -795,6 +796,7 @@ namespace GalraNo.GaldaRel.UI
 
             try 
             {
+                if (this.m_LimitToCurrentPractice) this.LmitCollsToCurrentPractice();
                 //Populate the Users
                 if(this.m_Users != null && this.m_Users.Count > 0) 
                 {
@@ -1898,15 +1900,15 @@ namespace GalraNo.GaldaRel.UI
 
                 // In single-select mode every IsSelected flag is cleared first, so that only the
                 // newly picked node's object stays selected.
-                foreach (EmrUser TmpUser in this.m_Users.GetSelectedItems())
+                foreach (EmrUser TmpUser in this.Users.GetSelectedItems())
                 {
                     TmpUser.IsSelected = false;
                 }
-                foreach (EmrUserGroup TmpTaskGroup in this.m_SecurityGroups.GetSelectedItems())
+                foreach (EmrUserGroup TmpTaskGroup in this.SecurityGroups.GetSelectedItems())
                 {
                     TmpTaskGroup.IsSelected = false;
                 }
-                foreach (EmrUserGroup TmpSecurityGroup in this.m_TaskGroups.GetSelectedItems())
+                foreach (EmrUserGroup TmpSecurityGroup in this.TaskGroups.GetSelectedItems())
                 {
                     TmpSecurityGroup.IsSelected = false;
                 }
