@@ -261,7 +261,7 @@ namespace GalraNo.GaldaRel
         /// Sets the column order on a grid to the specified token.
         /// </summary>
         /// <param name="grid">The grid.</param>
-        /// <param name="columnOrderToken">The column order token, ordered from left to right.</param>
+        /// <param name="columnOrderToken">The column order token, ordered by column index.</param>
         ///	<example>
         ///		To set the first 3 columns in order, use the following token:
         ///		<code>
@@ -270,15 +270,21 @@ namespace GalraNo.GaldaRel
         /// </example>
         public static void SetGridColumnOrder(DataGridView grid, string columnOrderToken)
         {
-            // The i-th token is the index of the column placed at display position i. For example,
-            // "2,0,1" shows column 2 first. A token count that differs from the column count is
+            // The i-th token is the display position of column i. For example, "2,0,1" shows
+            // column 0 third. A token count that differs from the column count is
             // silently ignored, and a non-numeric token throws FormatException.
             string[] columns = columnOrderToken.Split(',');
             if (columns.Length == grid.Columns.Count)
             {
                 for (int index = 0; index < columns.Length; index++)
                 {
-                    grid.Columns[int.Parse(columns[index])].DisplayIndex = index;
+                    for (int column = 0; column < columns.Length; column++)
+                    {
+                        if (int.Parse(columns[column]) == index)
+                        {
+                            grid.Columns[column].DisplayIndex = index;
+                        }
+                    }
                 }
             }
         }
