@@ -41,10 +41,10 @@ namespace GalraNo.NextMD.Templates
             if(!string.IsNullOrEmpty(val.Trim()))
             {
                 DateTime currentvalue;
-                // An 8-character value is read as yyyyMMdd, e.g. "20240315" gives 03/15/2024;
+                // An 8-character value without slashes is read as yyyyMMdd, e.g. "20240315" gives 03/15/2024;
                 // anything else goes through culture-dependent DateTime.Parse, and bad input
                 // throws.
-                if(val.Length == 8)
+                if(val.Length == 8 && val.IndexOf('/') < 0)
                 {
                     currentvalue = new DateTime(Convert.ToInt32(val.Substring(0, 4)), Convert.ToInt32(val.Substring(4, 2)), Convert.ToInt32(val.Substring(6, 2)));
                 }
