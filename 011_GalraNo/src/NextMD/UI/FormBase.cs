@@ -140,8 +140,7 @@ namespace GalraNo.NextMD.UI
                 if (m_PersistState)
                 {
                     // Layout is saved only in the Normal state, since maximized or minimized
-                    // bounds would restore badly; in those states the station is not deactivated
-                    // either.
+                    // bounds would restore badly; the station is deactivated in every state.
                     if (this.WindowState == FormWindowState.Normal)
                     {
                         UserListColumnPrefs myPrefs = new UserListColumnPrefs();
@@ -159,6 +158,13 @@ namespace GalraNo.NextMD.UI
                             // failed save does not leave the station marked active.
                             DeactivateStation(cdb);
                             myPrefs.Save(cdb, Session.CurrentUser);
+                        }
+                    }
+                    else
+                    {
+                        using (ClientDatabaseConnection cdb = new ClientDatabaseConnection())
+                        {
+                            DeactivateStation(cdb);
                         }
                     }
                 }
