@@ -137,6 +137,7 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 
                 // refresh ourselves
                 OnAutoRefresh();
+                Activate();
             }
             catch (Exception ex)
             {
@@ -241,8 +242,8 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 
             try
             {
-                // The panel is deactivated for the length of the import. Only the OnRefreshNow
-                // handler calls Activate again; the import-complete path just refreshes.
+                // The panel is deactivated for the length of the import. The import-complete path
+                // refreshes and calls Activate again, as does the OnRefreshNow handler.
                 Deactivate();
                 // Subscribing before ImportTemplate means an OnTemplateImported raised while the
                 // import is still running is still caught. The handler unsubscribes itself, so
