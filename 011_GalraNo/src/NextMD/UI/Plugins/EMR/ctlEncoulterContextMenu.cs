@@ -533,7 +533,15 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 				if (this.m_Objects.Length > 0)
 				{
 					EMRPreferenceCollection configs;
-					string patientId;
+					string patientId = string.Empty;
+
+					if (m_Objects[0] is NextMDCommunication)
+					{
+						using (ClientDatabaseConnection lookupDb = new ClientDatabaseConnection())
+						{
+							patientId = this.FindPatientID(lookupDb, (NextMDCommunication)m_Objects[0]);
+						}
+					}
 					
 					using (ClientDatabaseConnection cdb = new ClientDatabaseConnection())
 					using (TransactionalBlock scope = new TransactionalBlock(cdb))
@@ -547,15 +555,6 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 							if (configs.Count == 0)
 							{
 								throw new InvalidOperationException("Invalid configuration: EMRPatientEmailPath not found.");
-							}
-
-							if (newMsg.SenderType == DeliveryAddressType.Patient)
-							{
-								patientId = newMsg.SenderID;
-							}
-							else
-							{
-								patientId = NextMDCommunication.GetOriMsgPatientId(cdb, selectedMsg.Id);
 							}
 
 							PatientChart.AddMessage(cdb, m_CurrentUser, m_CurrentEnterpriseEmrId, patientId, encounter.Id, newMsg);
@@ -574,14 +573,15 @@ namespace GalraNo.NextMD.UI.Plugins.EMR
 						}
 
 						// Reached only when no exception was thrown. Otherwise the transaction is
-						// rolled back and the empty catch below discards the error without telling
-						// the user.
+						// rolled back and the catch below shows the error to the user.
 						scope.Complete();
 					}
 				}
 			}
-			catch
+			catch( Exception ex )
 			{
+				ExceptionHandler.ShowGUI = true;
+				ExceptionHandler.HandleException(ex);
 			}
 		}
 
