@@ -410,6 +410,7 @@ namespace GalraNo.NextMD.UI.Plugins
 		private void ForwardMessage()
 		{
             IEnrollmentRequest selectedItem = m_ocxEnrollmentRequestGrid.GetSelectedItem();
+            if (null == selectedItem) return;
             NGWebObject webContainer = new NGWebObject(selectedItem.RequestId, "Enrollment request Note Keeper");
 			try 
 			{
