@@ -372,7 +372,7 @@ namespace GalraNo.NextMD.UI.Plugins
 			try
 			{
 				string value;
-				if(m_mnuShowPendingItems.Visible)
+				if(m_mnuShowPendingItems.Available)
 				{
 					value = Session.CurrentUserPreferences.GetItem(
 						"NextMD", Session.CurrentUser.LoginId,
@@ -387,7 +387,7 @@ namespace GalraNo.NextMD.UI.Plugins
 				// therefore included.
 				m_ocxEnrollmentRequestGrid.IncludeNewAndPendingItems = m_mnuShowPendingItems.Checked;
 
-				if(m_mnuShowAcceptedItems.Visible)
+				if(m_mnuShowAcceptedItems.Available)
 				{
 					value = Session.CurrentUserPreferences.GetItem(
 						"NextMD", Session.CurrentUser.LoginId,
@@ -397,7 +397,7 @@ namespace GalraNo.NextMD.UI.Plugins
 				}
 				m_ocxEnrollmentRequestGrid.IncludeAcceptedItems = m_mnuShowAcceptedItems.Checked;
 
-				if(m_mnuShowRejectedItems.Visible)
+				if(m_mnuShowRejectedItems.Available)
 				{
 					value = Session.CurrentUserPreferences.GetItem(
 						"NextMD", Session.CurrentUser.LoginId,
@@ -407,7 +407,7 @@ namespace GalraNo.NextMD.UI.Plugins
 				}
 				m_ocxEnrollmentRequestGrid.IncludeRejectedItems = m_mnuShowRejectedItems.Checked;
 
-				if(m_mnuShowForwarded.Visible)
+				if(m_mnuShowForwarded.Available)
 				{
 					value = Session.CurrentUserPreferences.GetItem(
 						"NextMD", Session.CurrentUser.LoginId,
@@ -417,7 +417,7 @@ namespace GalraNo.NextMD.UI.Plugins
 				}
 				m_ocxEnrollmentRequestGrid.IncludeForwardedItems = m_mnuShowForwarded.Checked;
 
-				if(m_mnuShowDeletedItems.Visible)
+				if(m_mnuShowDeletedItems.Available)
 				{
 					value = Session.CurrentUserPreferences.GetItem(
 						"NextMD", Session.CurrentUser.LoginId,

@@ -419,7 +419,7 @@ namespace GalraNo.NextMD.UI.Plugins
                 // a stored value was applied.
                 m_ocxEnrollmentRequestGrid.IncludeNewAndPendingItems = m_mnuShowPendingItems.Checked;
 
-                if (m_mnuShowAcceptedItems.Visible)
+                if (m_mnuShowAcceptedItems.Available)
                 {
                     setting = Session.CurrentUserPreferences.GetItem("NextMD", Session.CurrentUser.LoginId, "OutboxEnrollments/Include Accepted Items");
                     if (bool.TryParse(setting, out valueFromSetting))
@@ -429,7 +429,7 @@ namespace GalraNo.NextMD.UI.Plugins
                 }
                 m_ocxEnrollmentRequestGrid.IncludeAcceptedItems = m_mnuShowAcceptedItems.Checked;
 
-                if (m_mnuShowRejectedItems.Visible)
+                if (m_mnuShowRejectedItems.Available)
                 {
                     setting = Session.CurrentUserPreferences.GetItem("NextMD", Session.CurrentUser.LoginId, "OutboxEnrollments/Include Rejected Items");
                     if (bool.TryParse(setting, out valueFromSetting))
@@ -439,7 +439,7 @@ namespace GalraNo.NextMD.UI.Plugins
                 }
                 m_ocxEnrollmentRequestGrid.IncludeRejectedItems = m_mnuShowRejectedItems.Checked;
 
-                if (m_mnuShowForwarded.Visible)
+                if (m_mnuShowForwarded.Available)
                 {
                     setting = Session.CurrentUserPreferences.GetItem("NextMD", Session.CurrentUser.LoginId, "OutboxEnrollments/Include Forwarded Items");
                     if (bool.TryParse(setting, out valueFromSetting))
@@ -449,7 +449,7 @@ namespace GalraNo.NextMD.UI.Plugins
                 }
                 m_ocxEnrollmentRequestGrid.IncludeForwardedItems = m_mnuShowForwarded.Checked;
 
-                if (m_mnuShowDeletedItems.Visible)
+                if (m_mnuShowDeletedItems.Available)
                 {
                     setting = Session.CurrentUserPreferences.GetItem("NextMD", Session.CurrentUser.LoginId, "OutboxEnrollments/Include Deleted Items");
                     if (bool.TryParse(setting, out valueFromSetting))
