@@ -270,8 +270,8 @@ namespace GalraNo.NextMD.UI
                 m_ofdBrowse.Filter = @"GZip Files (*.gz)|*.gz";
                 m_ofdBrowse.Multiselect = false;
                 // FileName is reset so a cancelled dialog leaves the path empty and nothing is
-                // extracted. The P12 and PEM handlers do not reset it, so a cancel there reuses
-                // the last chosen file.
+                // extracted. The P12 and PEM handlers do not reset it, but return when the
+                // dialog is cancelled.
                 m_ofdBrowse.FileName = string.Empty;
                 m_ofdBrowse.ShowDialog();
                 m_txtCertificateZipFile.Text = m_ofdBrowse.FileName;
@@ -283,22 +283,30 @@ namespace GalraNo.NextMD.UI
                         // The extraction folder is the temp path plus the archive name without its
                         // last extension. For example, "bundle.tar.gz" extracts to
                         // "%TEMP%bundle.tar". GetTempPath ends in a separator, so plain
-                        // concatenation forms a valid path. An existing folder is reused rather
-                        // than cleared.
+                        // concatenation forms a valid path. An existing folder is cleared first,
+                        // and the folder is removed after the import.
                         folderPath = folderPath + fileName;
                         using (var gzipStream = new GZipInputStream(inStream))
                         {
                             using (var tarArchive = TarArchive.CreateInputTarArchive(gzipStream))
                             {
-                                if (!Directory.Exists(folderPath))
+                                if (Directory.Exists(folderPath))
                                 {
-                                    Directory.CreateDirectory(folderPath);
+                                    Directory.Delete(folderPath, true);
                                 }
+                                Directory.CreateDirectory(folderPath);
                                 tarArchive.ExtractContents(folderPath);
                             }
                         }
                     }
-                    HandleZipFileContents(folderPath);
+                    try
+                    {
+                        HandleZipFileContents(folderPath);
+                    }
+                    finally
+                    {
+                        Directory.Delete(folderPath, true);
+                    }
                 }
             }
             catch (Exception ex)
@@ -313,7 +321,10 @@ namespace GalraNo.NextMD.UI
             {
                 m_ofdBrowse.Filter = @"Personal Information Exchance (*.p12)|*.p12";
                 m_ofdBrowse.Multiselect = false;
-                m_ofdBrowse.ShowDialog();
+                if (m_ofdBrowse.ShowDialog() != DialogResult.OK)
+                {
+                    return;
+                }
                 m_txtCertificateP12File.Text = m_ofdBrowse.FileName;
                 // A P12 is loaded only after an install password is on the entity. Without one,
                 // only the path text changes.
@@ -352,7 +363,10 @@ namespace GalraNo.NextMD.UI
             {
                 m_ofdBrowse.Filter = @"X.509 Certificate (*.pem)|*.pem";
                 m_ofdBrowse.Multiselect = false;
-                m_ofdBrowse.ShowDialog();
+                if (m_ofdBrowse.ShowDialog() != DialogResult.OK)
+                {
+                    return;
+                }
                 m_txtCertificatePEMFile.Text = m_ofdBrowse.FileName;
                 // The PEM file is read as a certificate. Only its DER bytes (RawData) are stored
                 // as base64, so any private key in the file is not kept.
@@ -449,8 +463,8 @@ namespace GalraNo.NextMD.UI
                     }
                 }
                 // The second pass lists all files, so the .txt files are seen again but match no
-                // case. Files left in the folder from an earlier extraction of an archive with the
-                // same name are imported too.
+                // case. The folder is cleared before extraction, so only the files of the current
+                // archive are imported.
                 filePaths = Directory.GetFiles(folderPath);
                 foreach (var filePath in filePaths)
                 {
@@ -515,8 +529,9 @@ namespace GalraNo.NextMD.UI
                     OnCertificateNodeSaved();
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                MessageBox.Show(ex.ToString());
             }
             finally
             {
