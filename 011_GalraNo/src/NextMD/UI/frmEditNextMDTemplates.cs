@@ -276,16 +276,16 @@ namespace GalraNo.NextMD.UI
 
                     this.ocxSelectTemplates1.AfterSelectionChange += new EventHandler(ocxSelectTemplates1_AfterSelectionChange);
                     this.ocxSelectTemplates1.BeforeSelectionChange += new EventHandler(ocxSelectTemplates1_BeforeSelectionChange);
-                    // Called once by hand so the right panel matches the initial selection before
-                    // any selection event fires.
-                    this.ocxSelectTemplates1_AfterSelectionChange(null, null);
-
                     // Years is selected before Days and Weeks are added, so a new set defaults to
                     // Years, the first item.
                     this.cmbRecurFreq.Items.Add(new RecurranceIntervalComboItem(this.m_sYears.Value, NextMDTemplateSetRecurranceIntervals.Years));
                     this.cmbRecurFreq.SelectedItem = this.cmbRecurFreq.Items[0];
                     this.cmbRecurFreq.Items.Add(new RecurranceIntervalComboItem(this.m_sDays.Value, NextMDTemplateSetRecurranceIntervals.Days));
                     this.cmbRecurFreq.Items.Add(new RecurranceIntervalComboItem(this.m_sWeeks.Value, NextMDTemplateSetRecurranceIntervals.Weeks));
+
+                    // Called once by hand so the right panel matches the initial selection before
+                    // any selection event fires.
+                    this.ocxSelectTemplates1_AfterSelectionChange(null, null);
 
                 }
 
@@ -572,6 +572,7 @@ namespace GalraNo.NextMD.UI
 		/// </summary>
 		private void Publish()
 		{
+            bool publishCompleted = false;
             using (frmEditTemplatesWarnings defwarnings = Factory.CreateInstance<frmEditTemplatesWarnings>())
             {
                 if (defwarnings == null)
@@ -629,16 +630,16 @@ namespace GalraNo.NextMD.UI
                                 if (emptyTemplatesFrm.SelectedAction == frmEmptyTemplateSetWarning.SelectedActions.Cancel)
                                 {
                                     // Returning here still runs the finally block, which
-                                    // re-enables the controls and clears the dirty flag even
-                                    // though nothing was published.
+                                    // re-enables the controls and leaves the dirty flag as it
+                                    // was, since nothing was published.
                                     return;
                                 }
 
                                 // If the user wants to just save but processing, do that, then exit the procedure
                                 if (emptyTemplatesFrm.SelectedAction == frmEmptyTemplateSetWarning.SelectedActions.SaveDontPublish)
                                 {
-                                    // Save updates the dirty flag itself, but the finally block
-                                    // then sets Dirty to false whatever Save returned.
+                                    // Save updates the dirty flag itself, and the finally block
+                                    // leaves that value as it is.
                                     this.Save();
                                     return;
                                 }
@@ -690,6 +691,7 @@ namespace GalraNo.NextMD.UI
 
                         m_Progress.Visible = false;
                         m_StatusText.Text = m_sTemplatesPublished.Value;
+                        publishCompleted = true;
 
                         // Only show the warnings form if the number forms that generated warnings is greater than 0
                         if (defwarnings.Count > 0)
@@ -714,9 +716,12 @@ namespace GalraNo.NextMD.UI
                         {
                             emptyTemplatesFrm.Dispose();
                         }
-                        // Dirty is cleared in every path out of publishing, including a cancelled
-                        // one or one that failed part way.
-                        Dirty = false;
+                        // Dirty is cleared only when publishing completed; a cancelled or failed
+                        // publish leaves it as it was.
+                        if (publishCompleted)
+                        {
+                            Dirty = false;
+                        }
                         this.mnuMain.Enabled = true;
                         this.ocxSelectTemplates1.Enabled = true;
                         this.tabControl1.Enabled = true;
@@ -740,6 +745,7 @@ namespace GalraNo.NextMD.UI
                 return;
             }
 
+            bool publishCompleted = false;
             using (frmEditTemplatesWarnings defwarnings = Factory.CreateInstance<frmEditTemplatesWarnings>())
             {
                 if (defwarnings == null)
@@ -833,6 +839,7 @@ namespace GalraNo.NextMD.UI
 
                         m_Progress.Visible = false;
                         m_StatusText.Text = m_sTemplatesPublished.Value;
+                        publishCompleted = true;
 
                         // Only show the warnings form if the number forms that generated warnings is greater than 0
                         if (defwarnings.Count > 0)
@@ -855,7 +862,10 @@ namespace GalraNo.NextMD.UI
                         {
                             emptyTemplatesFrm.Dispose();
                         }
-                        Dirty = false;
+                        if (publishCompleted)
+                        {
+                            Dirty = false;
+                        }
                         this.mnuMain.Enabled = true;
                         this.ocxSelectTemplates1.Enabled = true;
                         this.tabControl1.Enabled = true;
@@ -1260,6 +1270,11 @@ namespace GalraNo.NextMD.UI
 		{
 			this.Close();
 		}
+
+		private void mnuFileSave_Click(object sender, EventArgs e)
+		{
+			this.Dirty = !this.Save();
+		}
 		
 		private void mnuFilePublish_Click(object sender, EventArgs e)
 		{
@@ -1526,6 +1541,7 @@ namespace GalraNo.NextMD.UI
             // 
             this.mnuFileSave.Name = "mnuFileSave";
             resources.ApplyResources(this.mnuFileSave, "mnuFileSave");
+            this.mnuFileSave.Click += new System.EventHandler(this.mnuFileSave_Click);
             // 
             // mnuFilePublish
             // 
