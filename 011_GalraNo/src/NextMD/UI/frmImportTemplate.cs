@@ -220,11 +220,15 @@ namespace GalraNo.NextMD.UI
                 lvi.SubItems.Add(item.Name);
 
                 // Dates are converted to local time before formatting. A date without a value adds
-                // no subitem.
+                // an empty subitem.
                 if (item.DateAssigned.HasValue)
                     lvi.SubItems.Add(UtilityFunctions.GetLocalDateTime(item.DateAssigned).Value.ToShortDateString());
+                else
+                    lvi.SubItems.Add(string.Empty);
                 if (item.DateCompleted.HasValue)
                     lvi.SubItems.Add(UtilityFunctions.GetLocalDateTime(item.DateCompleted).Value.ToShortDateString());
+                else
+                    lvi.SubItems.Add(string.Empty);
 
                 m_lvTempsByPatient.Items.Add(lvi);
             }
@@ -349,7 +353,11 @@ namespace GalraNo.NextMD.UI
             listviewY = (ListViewItem)y;
 
             // Compare the two items
-            compareResult = ObjectCompare.Compare(listviewX.SubItems[ColumnToSort].Text, listviewY.SubItems[ColumnToSort].Text);
+            DateTime dateX, dateY;
+            if (DateTime.TryParse(listviewX.SubItems[ColumnToSort].Text, out dateX) && DateTime.TryParse(listviewY.SubItems[ColumnToSort].Text, out dateY))
+                compareResult = DateTime.Compare(dateX, dateY);
+            else
+                compareResult = ObjectCompare.Compare(listviewX.SubItems[ColumnToSort].Text, listviewY.SubItems[ColumnToSort].Text);
 
             // Calculate correct return value based on object comparison
             if (OrderOfSort == SortOrder.Ascending)
