@@ -178,8 +178,10 @@ namespace GalraNo.NextMD.UI
 				{
 					// Per-item failures are logged without a dialog, so one bad line item does not
 					// stop the remaining rows from loading.
+					bool oldShowGUI = ExceptionHandler.ShowGUI;
 					ExceptionHandler.ShowGUI = false;
 					ExceptionHandler.HandleException(ex);
+					ExceptionHandler.ShowGUI = oldShowGUI;
 				}
 			}
 			// This runs after the grid is filled. The default-response menus and the encounter
