@@ -38,6 +38,17 @@ namespace GalraNo.NextMD.UI
                 return m_Text;
             }
 
+            public override bool Equals(object obj)
+            {
+                ComboBoxItem other = obj as ComboBoxItem;
+                return other != null && other.ID == m_ID;
+            }
+
+            public override int GetHashCode()
+            {
+                return m_ID.GetHashCode();
+            }
+
             #region IEquatable<ComboBoxItem> Members
 
             /// <summary>
