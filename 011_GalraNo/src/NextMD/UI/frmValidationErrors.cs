@@ -26,9 +26,9 @@ namespace GalraNo.NextMD.UI
         /// <param name="errors">Collection of validation errors</param>
         public frmValidationErrors(ValidationErrorsCollection errors)
         {
-            // The errors argument is not stored here; callers set Errors after construction to
-            // fill the list.
+            // The errors argument is handed to the list control once the controls are built.
             InitializeComponent();
+            Errors = errors;
         }
 
         /// <summary> Gets or sets the errors. </summary>
