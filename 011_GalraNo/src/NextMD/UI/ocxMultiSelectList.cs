@@ -116,6 +116,7 @@ namespace GalraNo.NextMD.UI
 
             // Send ListView Events
             this.ListEventsEnabled = true;
+            this.ShowDeletedEventsEnabled = true;
         }
 
         private void ocxProvidersList_OnListItemUnSelected(NGWebNameValuePair itm)
