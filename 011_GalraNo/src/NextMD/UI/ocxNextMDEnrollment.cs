@@ -224,9 +224,8 @@ namespace GalraNo.NextMD.UI
 		{
 			if (m_CurrentEnrollment != null)
 			{
-				// Reads EmailAddresses[0] without checking the count, so the person needs at least
-				// one e-mail address before this runs.
-				if (!string.IsNullOrEmpty(m_CurrentEnrollment.Person.EmailAddresses[0].EmailAddress.Trim()))
+				// A person with no e-mail address is treated as having a missing e-mail.
+				if (m_CurrentEnrollment.Person.EmailAddresses.Count > 0 && !string.IsNullOrEmpty(m_CurrentEnrollment.Person.EmailAddresses[0].EmailAddress.Trim()))
 				{
 					// Email is present.  Hide the warning.
 					m_btnNewToken.Enabled = (m_CurrentEnrollment.EnrollmentStatus != PatientEnrollmentStatuses.Enrolled);
