@@ -163,7 +163,10 @@ namespace GalraNo.NextMD.UI
                     // under the images directory; otherwise only the fill colour shows.
                     if ( tmp.BackGroundImage.Trim() != string.Empty && File.Exists( Path.Combine( m_EmrImagesDirectory, tmp.BackGroundImage ) ) )
                     {
-                        g.DrawImage( Image.FromFile( Path.Combine( m_EmrImagesDirectory, tmp.BackGroundImage ) ), 0, 0 );
+                        using ( Image bgImage = Image.FromFile( Path.Combine( m_EmrImagesDirectory, tmp.BackGroundImage ) ) )
+                        {
+                            g.DrawImage( bgImage, 0, 0 );
+                        }
                     }
 
                     // Render the the controls offscreen
@@ -383,7 +386,10 @@ namespace GalraNo.NextMD.UI
 
                 if ( tmp.BackGroundImage.Trim() != string.Empty && File.Exists( Path.Combine( m_EmrImagesDirectory, tmp.BackGroundImage ) ) )
                 {
-                    g.DrawImage( Image.FromFile( Path.Combine( m_EmrImagesDirectory, tmp.BackGroundImage ) ), 0, 0 );
+                    using ( Image bgImage = Image.FromFile( Path.Combine( m_EmrImagesDirectory, tmp.BackGroundImage ) ) )
+                    {
+                        g.DrawImage( bgImage, 0, 0 );
+                    }
                 }
                 // Render the the controls offscreen
                 // NOTE - The panelPreview itself renders nothing.  It is the container for the controls
