@@ -289,7 +289,7 @@ namespace GalraNo.NextMD.UI
 			// not turn list events back on early. The finally block restores exactly that state.
 			bool populateEnabled = this.ListEventsEnabled;
 
-			if (m_Model == null)
+			if (m_Model == null || m_Model.Providers == null)
 				return;
 
 			this.ListEventsEnabled = false;
