@@ -641,7 +641,7 @@ namespace GalraNo.NextMD.UI
             allNodes = WinFormsUtility.TvGetFlatNodeList(Tree);
             for (int i = 0; i < allNodes.Count; i++)
             {
-                if (allNodes[i].Tag is NGWebNameValuePair)
+                if (allNodes[i].Tag is EMRUser)
                 {
                     totalUsers += 1;
                     if (allNodes[i].Checked)
@@ -664,8 +664,8 @@ namespace GalraNo.NextMD.UI
             int totalGroups = 0;
             for (int i = 0; i < allNodes.Count; i++)
             {
-                // A users count is taken from NGWebNameValuePair tags, which also match group tags
-                // if they derive from it. Groups are counted separately by their own types.
+                // The users count above is taken from EMRUser tags only. Groups are counted
+                // separately by their own types.
                 if (allNodes[i].Tag is EMRSecurityGroup || allNodes[i].Tag is EMRTaskGroup)
                 {
                     totalGroups += 1;
@@ -1288,10 +1288,10 @@ namespace GalraNo.NextMD.UI
                             }
                         }
                     }
-                    // Only reached when m_Selected is non-null; ClearAll just ran PopulateData,
-                    // which builds at least one root (a placeholder "(No results)" node when
-                    // nothing matched), so Nodes[0] exists whenever m_AllUsersGroups has been set.
-                    Tree.Nodes[0].EnsureVisible();
+                    // Only reached when m_Selected is non-null. ClearAll repopulates only a tree
+                    // that already has nodes, so before any data is loaded the tree is still empty.
+                    if (Tree.Nodes.Count > 0)
+                        Tree.Nodes[0].EnsureVisible();
                     this.RefreshSummaryPane();
                 }
 
@@ -1406,6 +1406,7 @@ namespace GalraNo.NextMD.UI
             this.Tree.Size = new System.Drawing.Size(349, 242);
             this.Tree.TabIndex = 3;
             this.Tree.BackColorChanged += new System.EventHandler(this.Tree_BackColorChanged);
+            this.Tree.BeforeCheck += new System.Windows.Forms.TreeViewCancelEventHandler(this.Tree_BeforeCheck);
             // 
             // m_TreeContextMenu
             // 
