@@ -67,9 +67,10 @@ namespace ImageGear.Recognition
 				{
 					RecognitionErrors.LogMessage("Freeing HIMG for ImGearRecPage");
 					int errorCode = NativeRecognition.kRecFreeImg(ImageHandle);
-					// An error from kRecFreeImg is thrown, including when this runs on the
+					// An error from kRecFreeImg is thrown only on explicit disposal, never on the
 					// finalizer thread.
-					RecognitionErrors.ThrowOnError(errorCode);
+					if (disposing)
+						RecognitionErrors.ThrowOnError(errorCode);
 					_Image = System.IntPtr.Zero; // so that we do not free multiple times.
 					_OwnsImage = false;
 				}
