@@ -413,8 +413,9 @@ namespace GalraNo
 					byte[] imgByteArray = m_ePadForm.GetImageByteArray(m_rectBounds.Width,
 						m_rectBounds.Height, m_eImageType, m_eDocumentType, out strBase64Image);
 					using (MemoryStream imgStream = new MemoryStream(imgByteArray))
+					using (Image imgLoaded = Image.FromStream(imgStream))
 					{
-						m_imageSignature = Image.FromStream(imgStream);
+						m_imageSignature = new Bitmap(imgLoaded);
 					}
 					byte[] encryptedImage = GetEncryptedImage(imgByteArray);
 					if (encryptedImage != null)
@@ -583,6 +584,7 @@ namespace GalraNo
 					receivedByte = cs.ReadByte();
 				}
 
+				ms.Position = 0;
 				Image image = new Bitmap(ms);
 				cs.Close();
 				fs.Close();
@@ -788,8 +790,7 @@ namespace GalraNo
 				return false;
 			}
 
-			if ((((NGValue)m_CurrentRow["document_Hash"]).IsNull) ||
-				(!HashMatch(((NGValue)m_CurrentRow["document_Hash"]).GetBytes(), m_byteHashCode)))
+			if ((bHashData != null) || (streamHashData != null))
 			{
 				if (bHashData != null)
 				{
