@@ -553,6 +553,7 @@ namespace GalraNo.EvdeVo
 					m_nButtonCancelId = -1;
 					m_nButtonRetryId = -1;
 					m_nButtonConfirmId = -1;
+					nResult = 0;
 				}
 
 				return nResult;
@@ -1514,8 +1515,9 @@ namespace GalraNo.EvdeVo
                 // example, a width of 400 gives 200 / 500 * 400 = 160.
                 int realImageHeight = Convert.ToInt32(((double)CanvasHeight / (double)CanvasWidth) * width);
                 Bitmap resizedImage = new Bitmap(rawimage, width, realImageHeight);
-                ImageConverter converter = new ImageConverter();
-                signatureImage = (byte[])converter.ConvertTo(resizedImage, typeof(byte[]));
+                MemoryStream resizedStream = new MemoryStream();
+                resizedImage.Save(resizedStream, rawimage.RawFormat);
+                signatureImage = resizedStream.ToArray();
 
 				this.Cursor = Cursors.Default;
 			}
