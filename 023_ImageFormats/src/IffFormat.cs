@@ -342,9 +342,12 @@ namespace ImageFormats
           }
           else
           {
-            control = (byte) ((int) this.GetBit(planeBytes[4], bit, 1) | (int) this.GetBit(planeBytes[5], bit, 0));
+            control = (byte) ((int) this.GetBit(planeBytes[planes - 2], bit, 1) | (int) this.GetBit(planeBytes[planes - 1], bit, 0));
           }
-          byte value = (byte) ((uint) this.GetBit(planeBytes[0], bit, 0) | (uint) this.GetBit(planeBytes[1], bit, 1) | (uint) this.GetBit(planeBytes[2], bit, 2) | (uint) this.GetBit(planeBytes[3], bit, 3));
+          byte value = (byte) 0;
+          for (int plane = 0; plane < planes - 2; ++plane)
+            value |= this.GetBit(planeBytes[plane], bit, plane);
+          byte level = (byte) ((int) value << 10 - planes | (int) value >> 2 * planes - 12);
           switch (control)
           {
             case 0:
@@ -362,11 +365,11 @@ namespace ImageFormats
               ++outIndex;
               buffer[outIndex] = buffer[outIndex - 3];
               ++outIndex;
-              buffer[outIndex] = (byte) ((uint) value << 4 | (uint) value);
+              buffer[outIndex] = level;
               ++outIndex;
               break;
             case 2:
-              buffer[outIndex] = (byte) ((uint) value << 4 | (uint) value);
+              buffer[outIndex] = level;
               ++outIndex;
               buffer[outIndex] = buffer[outIndex - 3];
               ++outIndex;
@@ -376,7 +379,7 @@ namespace ImageFormats
             case 3:
               buffer[outIndex] = buffer[outIndex - 3];
               ++outIndex;
-              buffer[outIndex] = (byte) ((uint) value << 4 | (uint) value);
+              buffer[outIndex] = level;
               ++outIndex;
               buffer[outIndex] = buffer[outIndex - 3];
               ++outIndex;
@@ -384,7 +387,7 @@ namespace ImageFormats
           }
           ++bit;
         }
-        for (int index = 0; index < length; index += 3)
+        for (int index = 0; index < width * 3; index += 3)
         {
           byte swap = content[raster.Offset + index];
           content[raster.Offset + index] = content[raster.Offset + index + 2];
@@ -1047,9 +1050,9 @@ namespace ImageFormats
 
       public void ReadChunkList(EndianStream stream, ref int PageNum)
       {
-        stream.ReadInt32();
+        uint listSize = (uint) stream.ReadInt32();
         uint chunkId = (uint) stream.ReadInt32();
-        for (uint index = 4; index < this.FormSize;)
+        for (uint index = 4; index < listSize;)
         {
           stream.ReadInt32();
           index += 4U;
