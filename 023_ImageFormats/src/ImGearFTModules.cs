@@ -364,7 +364,7 @@ namespace ImageFormats
 				{
 					i = blockSize;
 					ArrayResizer.a(data, 0, i, rlePacket.Value);
-					rlePacket.Count -= data.Length;
+					rlePacket.Count -= blockSize;
 				}
 				else
 				{
@@ -391,8 +391,8 @@ namespace ImageFormats
 					if (i + Byte > blockSize)
 					{
 						rlePacket.Value = ValueB;
-						rlePacket.Count = i + Byte - data.Length;
-						Byte = (byte)(data.Length - i);
+						rlePacket.Count = i + Byte - blockSize;
+						Byte = (byte)(blockSize - i);
 					}
 
 					ArrayResizer.a(data, i, Byte, ValueB);
