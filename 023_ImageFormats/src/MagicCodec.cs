@@ -149,6 +149,13 @@ internal partial class MagicCodec : RasterFormatBase
 		{
 			index.Offsets[num] = 0u;
 		}
+		// A table that starts with zero is read as one page placed right after the fixed header,
+		// matching GetPageCount and the layout WritePageTable uses for a single page.
+		if (index.PageCount == 0)
+		{
+			index.PageCount = 1;
+			index.Offsets[0] = 4100u;
+		}
 		// A page number past the table yields an index with no Codec or Header, which DecodePixels
 		// and CreatePage then dereference.
 		if (PageNum < index.PageCount)
