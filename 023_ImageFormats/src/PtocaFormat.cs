@@ -195,7 +195,7 @@ namespace ImageFormats
         {
             string lfNm = "Courier New";
             FontStyle fontStyle = FontStyle.Regular;
-            int lfHeight;
+            float lfHeight;
             if (header.Ptoca.IsFontChanged)
             {
                 if (header.Ptoca.Grid != null && header.Ptoca.CodedFont < header.Ptoca.GridSize)
@@ -245,9 +245,9 @@ namespace ImageFormats
                             break;
                     }
 
-                    lfHeight = header.Ptoca.Grid[header.Ptoca.CodedFont].wWidth * (int)G.DpiY / 1440;
+                    lfHeight = header.Ptoca.Grid[header.Ptoca.CodedFont].wWidth * G.DpiY / 1440f;
 
-                    Font = new Font(lfNm, lfHeight, fontStyle);
+                    Font = new Font(lfNm, lfHeight, fontStyle, GraphicsUnit.Pixel);
                 }
                 else
                 {
@@ -289,7 +289,7 @@ namespace ImageFormats
                             break;
 
                         case ModcaRasterFormat.MODCAMarkers.PRESENT_TEXT_DATA:
-                            for (ushort i = 0; i < Length; )
+                            for (ushort i = 0; i < Length - 8; )
                             {
                                 bool bCheck = PeekPtocaSignature(stream);
                                 if (hdr.Ptoca.OutputSize >= 256 || (bCheck && hdr.Ptoca.OutputSize > 0))
@@ -300,7 +300,7 @@ namespace ImageFormats
                                 }
 
                                 if (bCheck)
-                                    i += (ushort)ParseControls(stream, hdr, Length - i);
+                                    i += (ushort)ParseControls(stream, hdr, Length - 8 - i);
                                 else
                                 {
                                     byte read = (byte)stream.ReadByte();
@@ -679,7 +679,7 @@ namespace ImageFormats
             hdr.Ptoca.CodePage = cp500;
             hdr.Ptoca.Color = System.Drawing.Color.FromArgb(0, 0, 0);
             hdr.Ptoca.IsFontChanged = false;
-            int pageNo = -1;
+            int pageNo = 0;
             stream.ByteOrder = IGByteOrder.BIG_ENDIAN;
             bool fLoop = true;
             ModcaRasterFormat.MODCAMarkers Type;
