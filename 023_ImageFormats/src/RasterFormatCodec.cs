@@ -251,9 +251,9 @@ namespace ImageFormats
 				byte[] array2 = (byte[])raster.Content;
 				for (int j = 0; j < num; j += 4)
 				{
-					array2[raster.Offset + j] = array[j + 1];
-					array2[raster.Offset + j + 1] = array[j + 2];
-					array2[raster.Offset + j + 2] = array[j + 3];
+					array2[raster.Offset + j / 4 * 3] = array[j + 1];
+					array2[raster.Offset + j / 4 * 3 + 1] = array[j + 2];
+					array2[raster.Offset + j / 4 * 3 + 2] = array[j + 3];
 				}
 			}
 		}
