@@ -671,8 +671,7 @@ namespace ImageFormats
                 int j=0;
                 switch(tga.fh.Title.ColorMapEntrySize)
                 {
-                    case 8:  //Reset palette size to 2
-                        tempPalette = new ImGearRGBQuad[2];
+                    case 8:
                         for(int i = tga.fh.Title.ColorMapIndex; i < dataLenght; i++)
                             tempPalette[i].Red = tempPalette[i].Green = tempPalette[i].Blue = 
                                 (colorMapBuf[j++]);
@@ -684,7 +683,7 @@ namespace ImageFormats
                         {
                             tempPalette[i].Blue = (byte)((colorMapBuf[j+1] & 0x3E) <<2);
                             tempPalette[i].Green = (byte)(((colorMapBuf[j] & 0x07) << 5) 
-                                | ((colorMapBuf[j+1] & 0xA0) >>3));
+                                | ((colorMapBuf[j+1] & 0xC0) >>3));
                             tempPalette[i].Red = (byte)(colorMapBuf[j] & 0xF8);
                             j+=2;
                         }
@@ -877,7 +876,7 @@ namespace ImageFormats
        
                             if(rightLeft)
                             {
-                              for (int i = 0; i < tga.fh.Title.ImageWidth; ++i)
+                              for (int i = 0; i < tga.fh.Title.ImageWidth / 2; ++i)
                               {
                               short temp = srcPxRow[tga.fh.Title.ImageWidth -i-1];
                               srcPxRow[tga.fh.Title.ImageWidth -i-1]= srcPxRow[i];
@@ -901,7 +900,7 @@ namespace ImageFormats
                                 destRow8[lineRef.Offset + s++] = (byte)(temp & 0x1f);// 5 bits BLUE
                                 if(!igBitmap.ColorSpace.ContainsAlpha && !igBitmap.ColorSpace.ContainsExtra)
                                   continue;
-                                destRow8[lineRef.Offset + s++] = (byte)(temp >> 15); //Alpha 1 bit
+                                destRow8[lineRef.Offset + s++] = (byte)((temp >> 15) & 0x1); //Alpha 1 bit
                               }                              
                             }
                         }
@@ -924,16 +923,16 @@ namespace ImageFormats
                         }
                         break;
                     case 0x20: //32 bit data
-                        int rightLeftReadPos = tga.fh.Title.ImageWidth - 1, parsingPos = 0,
+                        int rightLeftReadPos = tga.fh.Title.ImageWidth * 4 - 1, parsingPos = 0,
                             normalReadPos = 0;
                         for (int i = 0; i < tga.fh.Title.ImageWidth; ++i)
                         {
                             if (rightLeft)
                             {
-                                destRow8[lineRef.Offset + parsingPos] = rowData8[rightLeftReadPos];
-                                destRow8[lineRef.Offset + parsingPos + 1] = rowData8[rightLeftReadPos - 1];
-                                destRow8[lineRef.Offset + parsingPos + 2] = rowData8[rightLeftReadPos - 2];
-                                destRow8[lineRef.Offset + parsingPos + 3] = rowData8[rightLeftReadPos - 3];
+                                destRow8[lineRef.Offset + parsingPos] = rowData8[rightLeftReadPos - 1];
+                                destRow8[lineRef.Offset + parsingPos + 1] = rowData8[rightLeftReadPos - 2];
+                                destRow8[lineRef.Offset + parsingPos + 2] = rowData8[rightLeftReadPos - 3];
+                                destRow8[lineRef.Offset + parsingPos + 3] = rowData8[rightLeftReadPos];
                                 rightLeftReadPos -= 4;
                             }
                             else
@@ -948,7 +947,7 @@ namespace ImageFormats
                         }
                         break;
                     default:
-                        for(int i=0; i < igBitmap.Width; i++)
+                        for(int i=0; i < (tga.fh.Title.PixelDepth == 1 ? scanlineSz : igBitmap.Width); i++)
                             destRow8[lineRef.Offset + i] = rowData8[i];
                         break;
                 }
