@@ -241,8 +241,7 @@ namespace ImageFormats
                             p1 |= ShiftBits(tt[inRawLength * k + startByteIndex] & (1 << curBit - 1), curBit - 4 + k);
                         }
 
-                        arr2[outDataIndex++] = (byte)(p2 >> 4);
-                        arr2[outDataIndex++] = (byte)p1;
+                        arr2[outDataIndex++] = (byte)(p2 | p1);
 
                         if (curBit > 1)
                             curBit -= 2;
@@ -544,6 +543,7 @@ namespace ImageFormats
                     else
                         decodingAction = new RowDecoder(DecodePacked8);
                     break;
+                case 16:
                 case 24:
                 case 32:
                     decodingAction = new RowDecoder(DecodeRgb);
