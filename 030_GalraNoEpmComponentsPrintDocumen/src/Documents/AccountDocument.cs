@@ -114,9 +114,9 @@ namespace GalraNo.Epm.Components.PrintDocuments.Documents
             string headerString = "Print Date## Guar Name## Guar Addr1## Guar Addr2## Guar CityStZip## Guar Country## Remit Name## Remit Addr1## Remit Addr2## Remit CityStZip";
             if (DisplayRemitPhone) headerString += "## Remit Phone";
             string detailString = "";
-            // The column header is filled only when details are off, yet detail rows are written
-            // only when details are on. With details off, each D1 line carries only its tag.
-            if (!DisplayDetailInformation)
+            // The column header is filled only when details are on, matching the detail rows
+            // written below.
+            if (DisplayDetailInformation)
                 detailString = "Date of Transaction## Account/Patient Name## Encounter Number## Description## Payment On Account## Payment Applied";
             StringBuilder sbOutputFile = new StringBuilder(); //for the entire output file
             StringBuilder sbOutputRow = new StringBuilder(); //for each row in the file
@@ -132,13 +132,13 @@ namespace GalraNo.Epm.Components.PrintDocuments.Documents
             {
                 sbOutputFile.Append("[ACCOUNT LEVEL RECEIPT "); sbOutputFile.Append(page); sbOutputFile.AppendLine("]");
                 sbOutputFile.Append("H1\t");
-                // The field order must match headerString. Guar Country has no value in this row,
-                // so the header and data columns differ by one.
+                // The field order must match headerString.
                 sbOutputRow.Append(DateTime.Now.ToString("MM/dd/yyyy")); sbOutputRow.Append("## ");
                 sbOutputRow.Append(stmt.ADFirstMiddleLastName); sbOutputRow.Append("## ");
                 sbOutputRow.Append(stmt.ADAddress1); sbOutputRow.Append("## ");
                 sbOutputRow.Append(stmt.ADAddress2); sbOutputRow.Append("## ");
                 sbOutputRow.Append(stmt.ADPersonCityStateZip); sbOutputRow.Append("## ");
+                sbOutputRow.Append(stmt.ADCountry); sbOutputRow.Append("## ");
                 sbOutputRow.Append(stmt.RTPracticeName); sbOutputRow.Append("## ");
                 sbOutputRow.Append(stmt.RTRemitAddress1); sbOutputRow.Append("## ");
                 sbOutputRow.Append(stmt.RTRemitAddress2); sbOutputRow.Append("## ");
@@ -150,9 +150,9 @@ namespace GalraNo.Epm.Components.PrintDocuments.Documents
                 sbOutputRow = sbOutputRow.Clear(); //clear the row
                 foreach (var detail in stmt.AccountReceiptDetails)
                 {
-                    sbOutputFile.Append("D1\t");
                     if (DisplayDetailInformation)
                     {
+                        sbOutputFile.Append("D1\t");
                         sbOutputRow.Append(detail.Date); sbOutputRow.Append("## ");
                         sbOutputRow.Append(detail.AcctPatientName); sbOutputRow.Append("## ");
                         sbOutputRow.Append(detail.EncounterNum); sbOutputRow.Append("## ");
