@@ -184,7 +184,7 @@ namespace GalraNo.Epm.Components.PrintDocuments.Documents
 				sbOutputRow.Append(Utilities.FormatMoney(stmt.Days90Balance)); sbOutputRow.Append("## ");
 				sbOutputRow.Append(Utilities.FormatMoney(stmt.Days120Balance)); sbOutputRow.Append("## ");
 				sbOutputRow.Append(Utilities.FormatMoney(stmt.TotalBalance)); sbOutputRow.Append("## ");
-				sbOutputRow.Append(Utilities.FormatMoney(stmt.StatementMessage));
+				sbOutputRow.Append(stmt.StatementMessage);
 				sbOutputFile.AppendLine(helper.AddDelimeterAndQualifier(sbOutputRow.ToString()));
 				sbOutputRow = sbOutputRow.Clear();
 				sbOutputFile.AppendLine("[END OF PAGE]");
