@@ -226,8 +226,8 @@ namespace GalraNo.Epm.Components.PrintDocuments.Documents
 			}
 
 			// Silent-mode setup from the stored queue name and ticket. When no queue name matches,
-			// ActivePrintQueue keeps its previous value and may still be null when the ticket is
-			// assigned.
+			// ActivePrintQueue keeps its previous value, or falls back to the local default queue
+			// when it has none.
 			if (MISC.SilentMode && _BBPPrintTicket != null)
 			{
 				MISC.WriteToDebugLogFile("In BBP LoadPrinterPreferences(): BBP print setup");
@@ -257,6 +257,11 @@ namespace GalraNo.Epm.Components.PrintDocuments.Documents
 						ActivePrintQueue = printer;
 						break; //Exiting inner for-each
 					}
+				}
+				if (ActivePrintQueue == null)
+				{
+					MISC.WriteToDebugLogFile("In BBP LoadPrinterPreferences(): No printer match, using default - " + _BBPPrintQueue);
+					ActivePrintQueue = LocalPrintServer.GetDefaultPrintQueue();
 				}
 				MISC.WriteToDebugLogFile("In BBP LoadPrinterPreferences(): set activeprintqueue");
 				ActivePrintQueue.UserPrintTicket = _BBPPrintTicket;
