@@ -164,7 +164,7 @@ namespace GalraNo.Epm.Components.PrintDocuments.Documents
                         }
 
                         //Get the first recorded occurance of the ExportHeader to build the main export Header
-                        if (_processedCount == 1 && _doc.ExportHeader != null && _doc.ExportHeader.Count() > 0)
+                        if (_h1Text.Length == 0 && _doc.ExportHeader != null && _doc.ExportHeader.Count() > 0)
                         {
                             _h1Text = _exportHelper.AddDelimeterAndQualifier(BuildMainH1FromFirstLetter(_doc.ExportHeader));
                         }
