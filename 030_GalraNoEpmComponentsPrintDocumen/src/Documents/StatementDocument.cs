@@ -303,8 +303,8 @@ namespace GalraNo.Epm.Components.PrintDocuments.Documents
                 _stringBuilder.Append("## ");
                 _stringBuilder.Append(Utilities.FormatMoney(_stmt.TotalBalance));
                 _stringBuilder.Append("## ");
-                // StatementMessage goes through FormatMoney and fills the last column, Stmt Msg.
-                _stringBuilder.Append(Utilities.FormatMoney(_stmt.StatementMessage));
+                // StatementMessage goes through RemoveBadDelimiters and fills the last column, Stmt Msg.
+                _stringBuilder.Append(_exportHelper.RemoveBadDelimiters(_stmt.StatementMessage));
                 _fileStringBuilder.AppendLine(_exportHelper.AddDelimeterAndQualifier(_stringBuilder.ToString()));
                 _stringBuilder = _stringBuilder.Clear();
 
