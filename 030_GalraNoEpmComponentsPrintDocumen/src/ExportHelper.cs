@@ -36,7 +36,9 @@ namespace GalraNo.Epm.Components.PrintDocuments
                 _stringBuilder.Append(ExportTextQualifier);
                 _stringBuilder.Append(ExportDelimeter);
             }
-            return _stringBuilder.ToString().TrimEnd(Convert.ToChar(ExportDelimeter));
+            char _delimiter = Convert.ToChar(ExportDelimeter);
+            string _result = _stringBuilder.ToString();
+            return _result.Length > 0 && _result[_result.Length - 1] == _delimiter ? _result.Substring(0, _result.Length - 1) : _result;
         }
 
         public string RemoveBadDelimiters(string pString)
