@@ -39,7 +39,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
             // An empty letter body returns before any loading, page sizing or header is done.
             if (string.IsNullOrEmpty(_letterDetail.LetterBody.LetterBody))
             {
-                return flowDocument;
+                return _flowDocument;
             }
             var range = new TextRange(_flowDocument.ContentStart, _flowDocument.ContentEnd);
            
@@ -103,7 +103,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
         {
             if (!string.IsNullOrEmpty(documentParent.LogoPath))
             {
-                BitmapImage practiceLogo = new BitmapImage(new Uri(documentParent.LogoPath));
+                BitmapImage practiceLogo = new BitmapImage(new Uri(Path.GetFullPath(documentParent.LogoPath)));
                 PracticeLogo.Source = practiceLogo;
             }
             
