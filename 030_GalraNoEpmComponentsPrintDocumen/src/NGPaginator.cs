@@ -22,8 +22,9 @@ namespace GalraNo.Epm.Components.PrintDocuments
             _Paginator = paginator;
             _PageSize = PageSize;
             _Margin = Margin;
-            // The inner paginator lays out at the full page size, not the size minus the margin.
-            _Paginator.PageSize = PageSize;
+            // The inner paginator lays out at the page size minus the margin on each side.
+            _Paginator.PageSize = new Size(
+                PageSize.Width - Margin.Width * 2, PageSize.Height - Margin.Height * 2);
         }
 
         public override DocumentPage GetPage(int pageNumber)
