@@ -75,6 +75,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
                         {
                             var item = doc.Value;
                             var pack = item.Value;
+                            PackageStore.RemovePackage(item.Key);
                             pack.Close();
                         }
 
@@ -82,6 +83,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
                     else
                     {
                         var pack = doc.Value.Value;
+                        PackageStore.RemovePackage(doc.Value.Key);
                         pack.Close();
                     }
 
