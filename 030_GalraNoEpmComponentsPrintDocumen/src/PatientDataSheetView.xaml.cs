@@ -267,7 +267,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
             {
                 // Errors are reported in a message box and not rethrown. The caller still receives
                 // the document, partly bound.
-                MessageBox.Show("Data binding for Patient Data Sheet failed. " + ex.Message + " " + ex.InnerException.StackTrace);
+                MessageBox.Show("Data binding for Patient Data Sheet failed. " + ex.Message + " " + (ex.InnerException != null ? ex.InnerException.StackTrace : ex.StackTrace));
             }
 
             return flowDocument;
