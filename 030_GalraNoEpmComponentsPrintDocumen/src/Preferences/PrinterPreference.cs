@@ -135,6 +135,7 @@ namespace GalraNo.Epm.Components.PrintDocuments.Preferences
                             lpQueues = localPrintServer.GetPrintQueues();
                         }
 
+                        pt = null;
                         strPtTicket = !smartReader["ng_print_ticket"].IsNull ? smartReader["ng_print_ticket"].GetValue().ToString() : ""; ;
                         if (!string.IsNullOrEmpty(strPtTicket))
                         {
@@ -306,7 +307,7 @@ namespace GalraNo.Epm.Components.PrintDocuments.Preferences
             arrSqlParams.Add(new SmartParam("@PrinterPrefernceDetailID", Guid.NewGuid(), ParameterDirection.Input));
             StringBuilder strSql = new StringBuilder();
             strSql.Append("UPDATE printer_preference_detail SET ");
-            strSql.Append("ng_print_ticket=@NGPrintTicket ");
+            strSql.Append("ng_print_ticket=@NGPrintTicket, printer_name=@PrinterName ");
             strSql.Append("WHERE doc_type_id=@DocTypeID AND enterprise_id=@EnterpriseID AND practice_id=@PracticeID AND specific_document_id=@SpecificDocumentID AND preference_type=@PreferenceType ");
             // Practice preferences match any station and user; user preferences are keyed by this
             // station and user as well.
