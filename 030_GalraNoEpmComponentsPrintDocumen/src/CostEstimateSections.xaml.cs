@@ -23,9 +23,8 @@ namespace GalraNo.Epm.Components.PrintDocuments
             if (!string.IsNullOrWhiteSpace(documentParent.LogoPath) && File.Exists(documentParent.LogoPath))
             {
                 // The logo is loaded only when the path is non-blank and the file exists, so a
-                // missing file leaves the Image empty instead of throwing. The path must be
-                // absolute for the Uri constructor.
-                var image = new System.Windows.Media.Imaging.BitmapImage(new Uri(documentParent.LogoPath));
+                // missing file leaves the Image empty instead of throwing.
+                var image = new System.Windows.Media.Imaging.BitmapImage(new Uri(Path.GetFullPath(documentParent.LogoPath)));
                 PracticeLogo.Source = image;
                 PracticeLogo.Stretch = System.Windows.Media.Stretch.Uniform;
             }

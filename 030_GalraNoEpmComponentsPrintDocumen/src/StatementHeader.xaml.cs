@@ -41,7 +41,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
             // setting logo code starts here
             if (!string.IsNullOrWhiteSpace(documentParent.LogoPath) && File.Exists(documentParent.LogoPath))
             {
-                var bitmap = new BitmapImage(new Uri(documentParent.LogoPath));
+                var bitmap = new BitmapImage(new Uri(Path.GetFullPath(documentParent.LogoPath)));
                 // Decodes the logo at 350 pixels wide to keep memory low; the displayed size is
                 // still set by MaxHeight and Stretch in the markup.
                 bitmap.DecodePixelWidth = 350;               

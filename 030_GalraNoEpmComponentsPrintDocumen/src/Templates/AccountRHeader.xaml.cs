@@ -38,7 +38,7 @@ namespace GalraNo.Epm.Components.PrintDocuments.Templates
             // The logo is skipped silently when the path is blank or the file does not exist.
             if (!string.IsNullOrWhiteSpace(documentAccount.LogoPath) && File.Exists(documentAccount.LogoPath))
             {
-                BitmapImage imgsrc = new BitmapImage(new Uri(documentAccount.LogoPath));
+                BitmapImage imgsrc = new BitmapImage(new Uri(Path.GetFullPath(documentAccount.LogoPath)));
                 // Decoding at 350 pixels wide limits memory use for large logo files.
                 imgsrc.DecodePixelWidth = 350;
 
