@@ -91,7 +91,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
                                 );
                 }
 
-                l_correctchar = l_int.ToString();
+                l_correctchar = (l_int % 10).ToString();
             }
             catch
             {

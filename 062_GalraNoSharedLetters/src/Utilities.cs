@@ -620,8 +620,7 @@ namespace GalraNo.Shared.Letters
 				}
 
 				// The result is the check digit that brings the sum of the digits to a multiple of
-				// 10. Digits 1,2,3,4,5 sum to 15, giving 10 - 5 = 5. A sum ending in 0 gives "10"
-				// rather than "0".
+				// 10. Digits 1,2,3,4,5 sum to 15, giving 10 - 5 = 5.
 				if (intTemp < 10)
 					intTemp = 10 - intTemp;
 				else
@@ -630,7 +629,7 @@ namespace GalraNo.Shared.Letters
 					intTemp = 10 - Convert.ToInt32(sTemp.Substring(sTemp.Length - 1, 1));
 				}
 
-				return intTemp.ToString();
+				return (intTemp % 10).ToString();
 			}
 			catch
 			{
