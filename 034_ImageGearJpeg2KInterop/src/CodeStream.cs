@@ -49,7 +49,7 @@ namespace ImageGear.Jpeg2KInterop
         [DllImport("IGJPEG2K14w.dll", EntryPoint = "?set_fussy@kdu_codestream@@QAEXXZ", CallingConvention = CallingConvention.ThisCall)]
         private static extern void fnKakaduCodeStreamSetFussy(IntPtr pNativeObject);
         [DllImport("IGJPEG2K14w.dll", EntryPoint = "?set_resilient@kdu_codestream@@QAEX_N@Z", CallingConvention = CallingConvention.ThisCall)]
-        private static extern void fnKakaduCodeStreamSetResilient(IntPtr pNativeObject);
+        private static extern void fnKakaduCodeStreamSetResilient(IntPtr pNativeObject, [MarshalAs(UnmanagedType.I1)] bool expect_ubiquitous_sops);
         /// <summary>
         /// The last argument is a region pointer; the wrapper always passes IntPtr.Zero, so no
         /// spatial region is applied.
@@ -362,9 +362,8 @@ namespace ImageGear.Jpeg2KInterop
                         fnKakaduCodeStreamSetFussy(this.NativeObject);
                         break;
                     case ImGearJPEG2KModes.RESILIENT:
-                        // This is called with only the instance pointer; no mode flag is passed
-                        // from here.
-                        fnKakaduCodeStreamSetResilient(this.NativeObject);
+                        // The flag is passed as false, the native default.
+                        fnKakaduCodeStreamSetResilient(this.NativeObject, false);
                         break;
                 }
             }
