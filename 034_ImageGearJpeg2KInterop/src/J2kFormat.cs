@@ -240,10 +240,10 @@ namespace ImageGear.Jpeg2KInterop
 				}
 				else if (TheHeader.Bpp <= 16)
 				{
-					// Depths from 13 to 16 bits are declared as 8 bits per channel, while 9 to 12
+					// Depths from 13 to 16 bits are declared as 16 bits per channel, while 9 to 12
 					// bits keep 12.
 					bps = new int[TheHeader.Cps];
-					bps[0] = 8; bps[1] = 8; bps[2] = 8;
+					bps[0] = 16; bps[1] = 16; bps[2] = 16;
 				}
 			}
 
