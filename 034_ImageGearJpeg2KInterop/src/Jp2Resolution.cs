@@ -49,7 +49,7 @@ namespace ImageGear.Jpeg2KInterop {
 		// float get_resolution (bool vertical) const
 		//
 		[DllImport("IGJPEG2K14w.dll", EntryPoint = "?get_resolution@jp2_resolution@@QAEM_N@Z", CallingConvention = CallingConvention.ThisCall)]
-		private static extern float get_resolution(IntPtr pNativeObject);
+		private static extern float get_resolution(IntPtr pNativeObject, bool vertical);
 		//
 		// void set_resolution (float res, bool vertical);
 		//
@@ -58,8 +58,8 @@ namespace ImageGear.Jpeg2KInterop {
 			float res, bool vertical);
 
 		/// <summary>
-		/// Truncated to a whole number: 299.7 reads as 299. The native reader takes no vertical
-		/// flag, while the setter always writes the vertical value.
+		/// Truncated to a whole number: 299.7 reads as 299. The reader and the setter both use
+		/// the vertical value.
 		/// </summary>
 		public int Resolution
 		{
@@ -68,7 +68,7 @@ namespace ImageGear.Jpeg2KInterop {
 				int res = 0;
 				try
 				{
-					res = (int)get_resolution(NativeObject);
+					res = (int)get_resolution(NativeObject, true);
 				}
 				catch(Exception ex)
 				{
@@ -93,7 +93,7 @@ namespace ImageGear.Jpeg2KInterop {
 		// float get_aspect_ratio(bool vertical) const
 		//
 		[DllImport("IGJPEG2K14w.dll", EntryPoint = "?get_aspect_ratio@jp2_resolution@@QAEM_N@Z", CallingConvention = CallingConvention.ThisCall)]
-		private static extern float get_aspect_ratio(IntPtr pNativeObject);
+		private static extern float get_aspect_ratio(IntPtr pNativeObject, bool vertical);
 
 		/// <summary>
 		/// The native float is widened to double, so it keeps float precision only.
@@ -105,7 +105,7 @@ namespace ImageGear.Jpeg2KInterop {
 				double res = 0.0;
 				try
 				{
-					res = get_aspect_ratio(NativeObject);
+					res = get_aspect_ratio(NativeObject, true);
 				}
 				catch(Exception ex)
 				{
