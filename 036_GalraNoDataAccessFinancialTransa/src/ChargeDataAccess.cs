@@ -1106,8 +1106,11 @@ namespace GalraNo.DataAccess.FinancialTransaction
             using (SmartDataReader reader = new SmartDataReader(query, client, sqlParams))
             {
                 // Only the first row is read. charge_id is expected to identify at most one
-                // charge.
-                reader.Read();
+                // charge. With no row the charge is missing, and null is returned.
+                if (!reader.Read())
+                {
+                    return null;
+                }
                 ret = FromReader(reader);
             }
 
@@ -1332,7 +1335,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
             {
                 // MAX yields exactly one row, so dataset[0] exists even for a source with no
                 // charges.
-                return dataset[0]["max_sequence_number"].GetInt16();
+                return dataset[0]["max_sequence_number"].GetNullableInt16() ?? 0;
             }
         }
         #endregion
