@@ -31,7 +31,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
         [OperationContract]
         IEnumerable<ChargeData> GetChargesBySource(string sourceType, Guid sourceId);
 
-        [OperationContract]
+        [OperationContract(Name = "GetChargesBySourceWithVoidOption")]
         IEnumerable<ChargeData> GetChargesBySource(string sourceType, Guid sourceId, bool includeVoidCharges);
 
         [OperationContract]
