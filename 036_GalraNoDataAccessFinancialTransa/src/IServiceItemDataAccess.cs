@@ -58,7 +58,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
         /// <summary>
         /// Overload of the method above that takes a list of libraries instead of one library id.
         /// </summary>
-        [OperationContract]
+        [OperationContract(Name = "GetServiceItemDataByCPT4CodeWithMultipleLibraries")]
         IEnumerable<ServiceItemData> GetServiceItemDataByCPT4CodeWith(string cpt4CodeID,List<ServiceItemLibraryData> serviceItemLibraries, DateTime serviceDate);
     }
 }
