@@ -16,13 +16,13 @@ namespace GalraNo.DataAccess.FinancialTransaction
         [OperationContract]
         IEnumerable<SimGroupMemberData> GetSimGroupMembers(string simGroupName);
 
-        [OperationContract]
+        [OperationContract(Name = "GetSimGroupMembersByLibrary")]
         IEnumerable<SimGroupMemberData> GetSimGroupMembers(Guid simLibraryId, string simGroupName);
 
         /// <summary>
         /// Adds payer and location to the library and group name filter.
         /// </summary>
-        [OperationContract]
+        [OperationContract(Name = "GetSimGroupMembersByLibraryPayerLocation")]
         IEnumerable<SimGroupMemberData> GetSimGroupMembers(Guid simLibraryId, string simGroupName, Guid payerId, Guid locationId);
     }
 }
