@@ -279,7 +279,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
         {
             var lockedInd = false;
             // The lock decision is made by the database function fn_is_encounter_locked.
-            string query = "SELECT [fn_is_encounter_locked] (@encounterId)";
+            string query = "SELECT [dbo].[fn_is_encounter_locked] (@encounterId)";
 
             if (_dbClient == null)
             {
@@ -488,6 +488,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
                     catch
                     {
                         client.RollbackSmartTransaction();
+                        throw;
                     }
                 }
             }
@@ -551,22 +552,21 @@ namespace GalraNo.DataAccess.FinancialTransaction
                 accid = Convert.ToString(Guid.Empty);
             }
 
-            // Because AND binds tighter than OR, the posting, empty closing date and batch filters
-            // below apply only to the account branch; the visit branch matches every transaction
-            // whose source is this encounter with source type 'V'.
+            // The visit and account branches are grouped in parentheses, so the posting, empty
+            // closing date and batch filters below apply to both branches.
             string updateTransactionsQuery = @"UPDATE transactions
                                 SET
 	                                closing_date = @ClosingDate,
                                     modify_timestamp=@ModifyTimestamp, 
                                     modified_by=@ModifiedBy
                                 WHERE
-	                                (source_id = @EncounterId1 and source_type = 'V')
+	                                ((source_id = @EncounterId1 and source_type = 'V')
                                     or 
                                     (source_id = @accountId and source_type in ('A','B') and trans_id IN (SELECT td.trans_id 
                                                                                                                from trans_detail td 
                                                                                                                where source_id = @EncounterId3 
                                                                                                                   and source_type = 'V'))	 	                                                               
-	                                and post_ind = 'Y'
+	                                ) and post_ind = 'Y'
 	                                and post_date IS not NULL
 	                                and isnull(closing_date,'') =''
 	                                and trans_id NOT IN (SELECT trans_id 
