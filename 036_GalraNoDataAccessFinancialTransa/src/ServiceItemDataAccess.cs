@@ -359,8 +359,8 @@ namespace GalraNo.DataAccess.FinancialTransaction
         public bool IsPatientResponsibleForSimForPayer(string serviceItemId, Guid serviceItemLibraryId, Guid payerId)
         {
             var sql = string.Empty;
-            // Only the existence of a payer-group row for this item, library and payer decides the
-            // result. The selected force_pat_resp_ind value is not read.
+            // The result is true only when a payer-group row for this item, library and payer
+            // exists with force_pat_resp_ind set.
             sql =
                 @" SELECT slpg.force_pat_resp_ind 
                 FROM service_item_mstr sim 
@@ -369,7 +369,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
                     and sim.service_item_id = slpg.service_item_id
                     and slpg.payer_id = @PayerId
                 WHERE sim.service_item_lib_id = @ServiceItemLibraryId and sim.service_item_id = @ServiceItemId
-                AND sim.delete_ind = 'N' ";
+                AND sim.delete_ind = 'N' AND slpg.force_pat_resp_ind = 'Y' ";
 
             List<SmartParam> parameters = new List<SmartParam>();
             parameters.Add(new SmartParam("@PayerId", payerId));
