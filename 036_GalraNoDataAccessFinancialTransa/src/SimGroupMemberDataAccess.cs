@@ -135,6 +135,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
                     .Append(@" FROM sim_group_members sgm 	
                              JOIN sim_groups sg    
                                 ON sgm.service_item_group_name = sg.service_item_group_name 
+                                AND sgm.service_item_lib_id = sg.service_item_lib_id
                              JOIN sim_group_location_payer sglp
                                 ON sgm.service_item_group_name = sglp.service_item_group_name ").AppendLine();
                 
@@ -165,7 +166,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
         }
 
         /// <summary>
-        /// Joins on both group name and library, unlike Read, so groups of the same name in other
+        /// Joins on both group name and library, so groups of the same name in other
         /// libraries cannot match.
         /// </summary>
         private IEnumerable<SimGroupMemberData> ReadFromSimGroupMembersOnly(string where, params SmartParam[] parms)
