@@ -24,10 +24,10 @@ namespace GalraNo.DataAccess.FinancialTransaction
         /// <summary>
         /// Narrows the lookup to a single financial class within the library and state.
         /// </summary>
-        [OperationContract]
+        [OperationContract(Name = "GetByFinancialClass")]
         TaxExemptionStateFinancialClassData Get(Guid libraryId, string state, Guid financialClassMasterListItemId);
 
-        [OperationContract]
+        [OperationContract(Name = "GetByState")]
         IEnumerable<TaxExemptionStateFinancialClassData> Get(string state);
 
         [OperationContract]

@@ -20,7 +20,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
         /// <summary>
         /// Returns the rows for a state across all libraries.
         /// </summary>
-        [OperationContract]
+        [OperationContract(Name = "GetByState")]
         IEnumerable<TaxExemptionStateSimStatusData> Get(string state);
 
         [OperationContract]
