@@ -158,9 +158,9 @@ namespace GalraNo.DataAccess.FinancialTransaction
             parms.Add(new SmartParam("@ChargeId", taxRateLogData.ChargeId, DBCommand.DbDataTypes.DBChar, ParameterDirection.Input));
             parms.Add(new SmartParam("@ProcessType", taxRateLogData.ProcessType, DBCommand.DbDataTypes.DBVarChar, ParameterDirection.Input));
             parms.Add(new SmartParam("@PersonId", taxRateLogData.PersonId, DBCommand.DbDataTypes.DBChar, ParameterDirection.Input));
-            parms.Add(new SmartParam("@Cpt4CodeId", taxRateLogData.Cpt4CodeId, DBCommand.DbDataTypes.DBDate, ParameterDirection.Input));
+            parms.Add(new SmartParam("@Cpt4CodeId", taxRateLogData.Cpt4CodeId, DBCommand.DbDataTypes.DBChar, ParameterDirection.Input));
 
-            parms.Add(new SmartParam("@ServiceItemId", taxRateLogData.ServiceItemId, DBCommand.DbDataTypes.DBDate, ParameterDirection.Input));
+            parms.Add(new SmartParam("@ServiceItemId", taxRateLogData.ServiceItemId, DBCommand.DbDataTypes.DBChar, ParameterDirection.Input));
             parms.Add(new SmartParam("@ServiceItemLibId", taxRateLogData.ServiceItemLibId, DBCommand.DbDataTypes.DBChar, ParameterDirection.Input));
             parms.Add(new SmartParam("@PayerId", taxRateLogData.PayerId, DBCommand.DbDataTypes.DBChar, ParameterDirection.Input));
 
