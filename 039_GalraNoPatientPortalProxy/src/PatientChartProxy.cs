@@ -330,7 +330,7 @@ namespace GalraNo.PatientPortal.Proxy
         /// <returns>Practices</returns>
         PhrUnlockedPractice[] IPatientChartManager.GetPersonPractices(Guid personId)
         {
-            return this.Invoke<PhrUnlockedPractice[]>("GetPractices", personId);
+            return this.Invoke<PhrUnlockedPractice[]>("GetPersonPractices", personId);
         }
         
         /// <summary>
