@@ -48,6 +48,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl.Internal.Listener
 
 	    HttpRequest httpRequest = null;
 	    // No entry means the request was not for the message path, so nothing is fetched.
+	    lock(_HttpRequests)
 	    if(_HttpRequests.ContainsKey( Thread.CurrentThread ))
 	    {
 		httpRequest = _HttpRequests[ Thread.CurrentThread ];
@@ -164,6 +165,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl.Internal.Listener
 	    HttpResponse	httpResponse = base.HandleRequest( httpRequest );
 
 	    // Remove request from request list
+	    lock(_HttpRequests)
 	    if(_HttpRequests.ContainsKey( Thread.CurrentThread ))
 	    {
 		// Clears any stale entry left by an earlier request on this thread before deciding whether
@@ -182,6 +184,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl.Internal.Listener
 	    else
 	    {
 		// Register request
+		lock(_HttpRequests)
 		_HttpRequests.Add( Thread.CurrentThread, httpRequest );
 
 		// 202 Accepted: the message itself is fetched later in ProcessEvent, not within this
