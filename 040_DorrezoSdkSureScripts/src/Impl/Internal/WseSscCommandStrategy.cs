@@ -116,11 +116,11 @@ namespace Dorrezo.Sdk.SureScripts.Impl.Internal
 			string serviceName = "axis2/services/";
 			if (webClient is MessagingService)
 			{
-				serviceName += "MessagingService";
+				serviceName += "MessagingService/";
 			}
 			else if (webClient is RegistrationService)
 			{
-				serviceName += "RegistrationService";
+				serviceName += "RegistrationService/";
 			}
 			else if (webClient is ConnectorInformationService)
 			{
