@@ -1331,14 +1331,14 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 					// fixed to three digits. For example, 2:05:09.007 PM local time at UTC-5
 					// becomes "...T19:05:09.007Z". The quoted separators keep the culture from
 					// replacing ':' or '-'.
-					XmlText newActiveStartTimeText = rootElement.CreateTextNode(source.ActiveStartTime.ToUniversalTime().ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fffZ", System.Globalization.DateTimeFormatInfo.CurrentInfo));
+					XmlText newActiveStartTimeText = rootElement.CreateTextNode(source.ActiveStartTime.ToUniversalTime().ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fffZ", System.Globalization.DateTimeFormatInfo.InvariantInfo));
 					newActiveStartTime.AppendChild(newActiveStartTimeText);
 					target.AppendChild(newActiveStartTime);
 				}
 				if (source.ActiveEndTime != null)
 				{
 					XmlElement newActiveEndTime = rootElement.CreateElement(ResolvePrefix("rootsurescriptsdata"), "ActiveEndTime", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
-					XmlText newActiveEndTimeText = rootElement.CreateTextNode(source.ActiveEndTime.ToUniversalTime().ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fffZ", System.Globalization.DateTimeFormatInfo.CurrentInfo));
+					XmlText newActiveEndTimeText = rootElement.CreateTextNode(source.ActiveEndTime.ToUniversalTime().ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fffZ", System.Globalization.DateTimeFormatInfo.InvariantInfo));
 					newActiveEndTime.AppendChild(newActiveEndTimeText);
 					target.AppendChild(newActiveEndTime);
 				}
@@ -1465,14 +1465,14 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 					XmlElement newActiveStartTime = rootElement.CreateElement(ResolvePrefix("rootsurescriptsdata"), "ActiveStartTime", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
 					// Only set values are written; a null nullable leaves the element out
 					// entirely.
-					XmlText newActiveStartTimeText = rootElement.CreateTextNode(source.ActiveStartTime.Value.ToUniversalTime().ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fffZ", System.Globalization.DateTimeFormatInfo.CurrentInfo));
+					XmlText newActiveStartTimeText = rootElement.CreateTextNode(source.ActiveStartTime.Value.ToUniversalTime().ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fffZ", System.Globalization.DateTimeFormatInfo.InvariantInfo));
 					newActiveStartTime.AppendChild(newActiveStartTimeText);
 					target.AppendChild(newActiveStartTime);
 				}
 				if (source.ActiveEndTime.HasValue)
 				{
 					XmlElement newActiveEndTime = rootElement.CreateElement(ResolvePrefix("rootsurescriptsdata"), "ActiveEndTime", "http://www.vendor.example/sdk/crs/ssc/1_2_0/surescripts/data");
-					XmlText newActiveEndTimeText = rootElement.CreateTextNode(source.ActiveEndTime.Value.ToUniversalTime().ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fffZ", System.Globalization.DateTimeFormatInfo.CurrentInfo));
+					XmlText newActiveEndTimeText = rootElement.CreateTextNode(source.ActiveEndTime.Value.ToUniversalTime().ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fffZ", System.Globalization.DateTimeFormatInfo.InvariantInfo));
 					newActiveEndTime.AppendChild(newActiveEndTimeText);
 					target.AppendChild(newActiveEndTime);
 				}
