@@ -208,7 +208,7 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 
 		    string		message = " Connected to " + qualifier.ConnectorUrl + ".";
 		    message += " Remote address is " + OpenSessionResult.ipAddress + ".";
-		    message += " Session token is " + OpenSessionResult.sessionToken + ".";
+		    message += " Session token received.";
 		    if(!string.IsNullOrEmpty(ConnectionInfo.Manufacturer))
 			message += " Connector manufacturer is '" + ConnectionInfo.Manufacturer + "'.";
 		    if(!string.IsNullOrEmpty(ConnectionInfo.Version))
@@ -268,8 +268,9 @@ namespace Dorrezo.Sdk.SureScripts.Impl
 	    if(_EventListener != null)
 	    {
 		_EventListener.Stop();
-		// The listener object also stays in the session context under "ssc.eventlistener", and
-		// StartEventListener would reuse it.
+		// The listener object is also cleared from the session context under "ssc.eventlistener",
+		// so StartEventListener creates a new one.
+		Context.Set( ContextScope.Session, "ssc.eventlistener", null );
 		_EventListener = null;
 	    }
 	}
