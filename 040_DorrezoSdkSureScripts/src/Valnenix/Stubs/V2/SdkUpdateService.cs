@@ -76,7 +76,7 @@ namespace Dorrezo.Sdk.SureScripts.Valnenix.Stubs.V2 {
         
         /// <remarks/>
         [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.ixrevia.com/schema/hcca/ssc/sdkupdate/v2/GetUpdatePackageV" +
-            "ersionss", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Bare)]
+            "ersions", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Bare)]
         [return: System.Xml.Serialization.XmlArrayItemAttribute("updatePackageVersion", IsNullable=false)]
         [return: System.Xml.Serialization.XmlArrayAttribute("GetUpdatePackageVersionsResponse", Namespace="http://www.ixrevia.com/schema/hcca/ssc/sdkupdate/v2")]
         public UpdatePackageVersion[] GetUpdatePackageVersions([System.Xml.Serialization.XmlElementAttribute("GetUpdatePackageVersions", Namespace="http://www.ixrevia.com/schema/hcca/ssc/sdkupdate/v2")] GetUpdatePackageVersions GetUpdatePackageVersions1) {
