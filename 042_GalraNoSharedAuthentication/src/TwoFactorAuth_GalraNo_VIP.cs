@@ -142,13 +142,12 @@ namespace GalraNo.Shared.Authentication
           // The one-time code is checked before the password, so a bad code is reported as a
           // second-factor failure even when the password is also wrong.
           var secondFact = m_Authenticator2.Validate(ctrl.OTP);
-          if (secondFact.ResultCode == AuthenticatorResultCodesEnum.FAILURE)
+          if (secondFact.ResultCode != AuthenticatorResultCodesEnum.SUCCESS)
             return new TwoFactorAuthResult(secondFact, TwoFactorAuthResultCodesEnum.FAILURE_OF_SECOND_FACTOR);
 
           var firstFact = m_Authenticator1.Validate(GalraNoUser.UserName, ctrl.GalraNoPwd, ctrl.PracticeID);
-          // Only FAILURE stops the process; any other non-success code from either factor drops
-          // through to the success result.
-          if (firstFact.ResultCode == AuthenticatorResultCodesEnum.FAILURE)
+          // Any non-success code from either factor stops the process.
+          if (firstFact.ResultCode != AuthenticatorResultCodesEnum.SUCCESS)
             return new TwoFactorAuthResult(firstFact, TwoFactorAuthResultCodesEnum.FAILURE_OF_FIRST_FACTOR);
 
           // if we are here then we're both validated as good
@@ -174,11 +173,11 @@ namespace GalraNo.Shared.Authentication
       {
         // A control of the wrong type produces a FAILURE result here, not an exception.
         var secondFact = m_Authenticator2.Validate(c2);
-        if (secondFact.ResultCode == AuthenticatorResultCodesEnum.FAILURE)
+        if (secondFact.ResultCode != AuthenticatorResultCodesEnum.SUCCESS)
           return new TwoFactorAuthResult(secondFact, TwoFactorAuthResultCodesEnum.FAILURE_OF_SECOND_FACTOR);
 
         var firstFact = m_Authenticator1.Validate(c1);
-        if (firstFact.ResultCode == AuthenticatorResultCodesEnum.FAILURE)
+        if (firstFact.ResultCode != AuthenticatorResultCodesEnum.SUCCESS)
           return new TwoFactorAuthResult(firstFact, TwoFactorAuthResultCodesEnum.FAILURE_OF_FIRST_FACTOR);
 
         // if we are here then we're both validated as good
