@@ -17,8 +17,13 @@ namespace RosettaNetworkUpdate
         {
             InitializeComponent();
             BuildInstallerList(installToEnvironmentsList);
-            // Installation starts as soon as the control is constructed, on a worker thread, so
-            // the constructor returns before any environment is updated.
+        }
+
+        protected override void OnLoad(EventArgs e)
+        {
+            base.OnLoad(e);
+            // Installation starts when the control is loaded, on a worker thread, so
+            // handlers attached after construction are in place before any environment is updated.
             InstallAll();
         }
 
