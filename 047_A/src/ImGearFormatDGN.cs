@@ -183,10 +183,10 @@ namespace A
                 }
 
                 int[] bitsPerChannel;
-                if (codec.H == ImGearColorSpaceIDs.ImGearColorSpaceGray)
-                    bitsPerChannel = new int[3];
-                else
+                if (codec.H == ImGearColorSpaceIDs.ImGearColorSpaceGray || codec.H == ImGearColorSpaceIDs.ImGearColorSpacePalette)
                     bitsPerChannel = new int[1];
+                else
+                    bitsPerChannel = new int[3];
 
                 int j = 0;
                 // Every channel is set to 8 bits.
