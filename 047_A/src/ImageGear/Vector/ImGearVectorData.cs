@@ -499,10 +499,10 @@ namespace ImageGear.Vector
         internal void InvalidateRect(int page, int layer, ref System.Drawing.Rectangle apt)
         {
             GlobalsUOFVectorS.RECT rect = new GlobalsUOFVectorS.RECT();
-            rect.left = (IntPtr)apt.Left;
-            rect.top = (IntPtr)apt.Top;
-            rect.right = (IntPtr)(apt.Left + apt.Width - 1);
-            rect.bottom = (IntPtr)(apt.Top + apt.Height - 1);
+            rect.left = apt.Left;
+            rect.top = apt.Top;
+            rect.right = apt.Left + apt.Width - 1;
+            rect.bottom = apt.Top + apt.Height - 1;
 
             GlobalsUOFVectorS.VctrDataInvalidateRect(m_data, page, layer, ref rect);
 
@@ -544,16 +544,16 @@ namespace ImageGear.Vector
         internal void RenderToDC(IntPtr pCanvasCopy, IntPtr ActiveDC, int iSaveActiveDC,  System.Drawing.Rectangle rcSource, System.Drawing.Rectangle rcTarget, int iView, byte bitBltSrcCopy, byte bitBltSrcPaint, byte bitBltMergePaint, bool bTransparent)
         {
             GlobalsUOFVectorS.RECT rSource = new GlobalsUOFVectorS.RECT();
-            rSource.left = (IntPtr)rcSource.Left;
-            rSource.top = (IntPtr)rcSource.Top;
-            rSource.right = (IntPtr)rcSource.Width;
-            rSource.bottom = (IntPtr)rcSource.Height;
+            rSource.left = rcSource.Left;
+            rSource.top = rcSource.Top;
+            rSource.right = rcSource.Width;
+            rSource.bottom = rcSource.Height;
 
             GlobalsUOFVectorS.RECT rTarget = new GlobalsUOFVectorS.RECT();
-            rTarget.left = (IntPtr)rcTarget.Left;
-            rTarget.top = (IntPtr)rcTarget.Top;
-            rTarget.right = (IntPtr)rcTarget.Width;
-            rTarget.bottom = (IntPtr)rcTarget.Height;
+            rTarget.left = rcTarget.Left;
+            rTarget.top = rcTarget.Top;
+            rTarget.right = rcTarget.Width;
+            rTarget.bottom = rcTarget.Height;
 
             Int32 err = GlobalsUOFVectorS.VctrDataRenderToDC(m_data, pCanvasCopy, ActiveDC, iSaveActiveDC, ref rSource, 
                                                                           ref rTarget, iView, (bTransparent == true) ? -1 : 0, 
@@ -568,16 +568,16 @@ namespace ImageGear.Vector
         internal void RenderToRGBA(byte[] pData, int iView, int iPage, System.Drawing.Rectangle rcSource, System.Drawing.Rectangle rcTarget, int iPitch, byte bitBltSrcCopy, byte bitBltSrcPaint, byte bitBltMergePaint, bool bTransparent)
         {
             GlobalsUOFVectorS.RECT rSource = new GlobalsUOFVectorS.RECT();
-            rSource.left = (IntPtr)rcSource.Left;
-            rSource.top = (IntPtr)rcSource.Top;
-            rSource.right = (IntPtr)rcSource.Width;
-            rSource.bottom = (IntPtr)rcSource.Height;
+            rSource.left = rcSource.Left;
+            rSource.top = rcSource.Top;
+            rSource.right = rcSource.Width;
+            rSource.bottom = rcSource.Height;
 
             GlobalsUOFVectorS.RECT rTarget = new GlobalsUOFVectorS.RECT();
-            rTarget.left = (IntPtr)rcTarget.Left;
-            rTarget.top = (IntPtr)rcTarget.Top;
-            rTarget.right = (IntPtr)rcTarget.Width;
-            rTarget.bottom = (IntPtr)rcTarget.Height;
+            rTarget.left = rcTarget.Left;
+            rTarget.top = rcTarget.Top;
+            rTarget.right = rcTarget.Width;
+            rTarget.bottom = rcTarget.Height;
 
             Int32 err = GlobalsUOFVectorS.VctrDataRenderToRGBA(m_data, pData, iView, iPage, ref rSource, ref rTarget, iPitch, (bTransparent == true) ? -1 : 0, bitBltSrcCopy, bitBltSrcPaint, bitBltMergePaint);
         }
@@ -898,15 +898,15 @@ namespace A.YUD.Auof
         public static extern int VctrPEntSetRGBA(IntPtr pEnt, [In][Out] ImGearVectorColor[] pArray);
 
         /// <summary>
-        /// The fields are pointer-sized, so the struct is 16 bytes in a 32-bit process and 32 bytes
-        /// in a 64-bit one. Values are set by casting int to IntPtr.
+        /// The fields are 32-bit, so the struct is 16 bytes in both 32-bit and 64-bit processes.
+        /// Values are set directly from int.
         /// </summary>
         public struct RECT
         {
-            public IntPtr left;
-            public IntPtr top;
-            public IntPtr right;
-            public IntPtr bottom;
+            public Int32 left;
+            public Int32 top;
+            public Int32 right;
+            public Int32 bottom;
         }
     }
 }
