@@ -56,7 +56,7 @@ namespace A
 			get 
 			{ 
 				QHD list = this.UL;
-				if (list.B >= 0ul) return null;
+				if (list.B == 0ul) return null;
 				return list.C(0ul); 
 			}
 		}
@@ -65,8 +65,8 @@ namespace A
 			get 
 			{ 
 				QHD list = this.UL; 
-				if (list.B >= 0ul) return null;
-				return list.C(list.B); 
+				if (list.B == 0ul) return null;
+				return list.C(list.B - 1ul); 
 			}
 		}
 
