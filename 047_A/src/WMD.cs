@@ -30,7 +30,7 @@ namespace A
 		}
 		public void HD(string name, string secondName, bool firstFlag, bool secondFlag, MRD data, string text)
 		{
-			this.UB(name, this.I, firstFlag, secondFlag);
+			this.UB(name, secondName, firstFlag, secondFlag);
 			this.segmentData			= data;
 			this.segmentText			= text;
 		}

@@ -2,14 +2,8 @@
 // list and the list it names.
 namespace A
 {
-    /// <summary>An event whose type (I) is kept when its namespace is set (WMD.HD).</summary>
-    internal class LFD : ImGearEvent
-    {
-        public string I
-        {
-            get { return this.eventType; }
-        }
-    }
+    /// <summary>The event base of a path segment (WMD).</summary>
+    internal class LFD : ImGearEvent { }
 
     internal interface VLD : JED { }
 
