@@ -378,7 +378,7 @@ namespace A
         public static extern int NE(IntPtr A, ImageGear.Vector.ImGearVectAttrib B, ref IntPtr C);
 
         [DllImport(A, EntryPoint = "i_IG_vect_ent_create_attrib")]
-        public static extern int OE(IntPtr A, ImageGear.Vector.ImGearVectAttrib B, Object C);
+        public static extern int OE(IntPtr A, ImageGear.Vector.ImGearVectAttrib B, ref IntPtr C);
 
         [DllImport(A, EntryPoint = "i_IG_vect_ent_remove_attrib")]
         public static extern int PE(IntPtr A, ImageGear.Vector.ImGearVectAttrib B);

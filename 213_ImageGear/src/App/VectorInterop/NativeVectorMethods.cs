@@ -300,12 +300,8 @@ namespace App.VectorInterop
 		public static extern int EntGetAttribflags(IntPtr entity, ref int flags);
 		[DllImport("igvect17nu.dll", EntryPoint = "i_IG_vect_ent_get_attrib")]
 		public static extern int EntGetAttrib(IntPtr entity, ImGearVectAttrib attrib, ref IntPtr value);
-		/// <summary>
-		/// The value is declared as object, so its marshaled form follows the default rules for
-		/// object parameters rather than an IntPtr.
-		/// </summary>
 		[DllImport("igvect17nu.dll", EntryPoint = "i_IG_vect_ent_create_attrib")]
-		public static extern int EntCreateAttrib(IntPtr entity, ImGearVectAttrib attrib, object value);
+		public static extern int EntCreateAttrib(IntPtr entity, ImGearVectAttrib attrib, ref IntPtr value);
 		[DllImport("igvect17nu.dll", EntryPoint = "i_IG_vect_ent_remove_attrib")]
 		public static extern int EntRemoveAttrib(IntPtr entity, ImGearVectAttrib attrib);
 		/// <summary>
