@@ -400,9 +400,9 @@ namespace GalraNo.EMR.Dialogs.DrugInteraction.View
             _acknowledgeButton.Enabled = false;
             _acknowledgeCombobox.Enabled = false;
             txtComment.Enabled = false;
-            // This overrides the designer's disabled state, so Done is usable until the first
+            // This keeps the designer's disabled state, so Done stays off until the first
             // acknowledgement recomputes it.
-            _doneButton.Enabled = true;
+            _doneButton.Enabled = false;
             _cancelButton.Visible = ShowCancel;
             btnAlertProviders.Visible = ShowAlertProvider;
 
@@ -494,6 +494,9 @@ namespace GalraNo.EMR.Dialogs.DrugInteraction.View
 
             if (item != null)
             {
+                _acknowledgeButton.Enabled = true;
+                _acknowledgeCombobox.Enabled = true;
+                txtComment.Enabled = true;
                 txtDesc.Text = (string.IsNullOrEmpty(item.Description2)) ?
                     item.Description.Replace("\n", "").Replace("\r", "") :
                     item.Description2.Replace("\n", "").Replace("\r", "");
