@@ -391,11 +391,11 @@ namespace ImageGear.ART.Forms
             }
             else if (buttonZoom.Checked)
             {
-                // Zoom depends only on the drag direction: each step scales the Z translation by
+                // Zoom depends only on the drag direction: each vertical step scales the Z translation by
                 // 1.3 or by its inverse.
                 if (yo > 0)
                     saved_view_matrix[14] *= 1.3f;
-                else
+                else if (yo < 0)
                     saved_view_matrix[14] /= 1.3f;
 
                 view.SetMatrix(saved_view_matrix);

@@ -412,11 +412,11 @@ namespace ImageGear.ART.Forms
 
 			if( buttonZoom.Checked )
 			{
-				// Only the drag direction counts: each move scales depth by 1.3 or its inverse,
+				// Only the drag direction counts: each vertical move scales depth by 1.3 or its inverse,
 				// whatever the distance.
 				if( ty > 0 )
 					saved_view_matrix[14] *= 1.3f;
-				else
+				else if( ty < 0 )
 					saved_view_matrix[14] /= 1.3f;
 
 				view.SetMatrix( saved_view_matrix );
