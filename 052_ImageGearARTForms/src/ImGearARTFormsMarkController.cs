@@ -229,12 +229,15 @@ namespace ImageGear.ART.Forms
 
 			// The corners are converted to device coordinates because the mouse point is compared
 			// in device space; rotation or flipping can reorder them.
-			markControllerData.Annotator.Page.ConvertCoordinates(
-				markControllerData.Annotator.PageView,
-				markControllerData.Annotator.PageView.Display,
-				markControllerData.Annotator.PageView.CreateGraphics(),
-				ImGearCoordConvModes.ImageToDevice,
-				points);
+			using (Graphics graphics = markControllerData.Annotator.PageView.CreateGraphics())
+			{
+				markControllerData.Annotator.Page.ConvertCoordinates(
+					markControllerData.Annotator.PageView,
+					markControllerData.Annotator.PageView.Display,
+					graphics,
+					ImGearCoordConvModes.ImageToDevice,
+					points);
+			}
 
 			// Sorting puts the smallest corner first and the largest last, so points[0] and
 			// points[3] can bound the hit test whatever the orientation.
