@@ -176,10 +176,11 @@ namespace ImageGear.ART.Forms
         {
             switch (m_Mark.Type)
             {
-                // Filled shapes and text marks write the width to Border.Width. Unlike the style
-                // handler above, there is no null check on Border here.
+                // Filled shapes and text marks write the width to Border.Width. As in the style
+                // handler above, a mark with no border drops the width.
                 case ImGearARTMarkType.Rectangle:
-                    ((ImGearARTRectangle)m_Mark).Border.Width = (int)this.numWidth.Value;
+                    if (((ImGearARTRectangle)m_Mark).Border != null)
+                        ((ImGearARTRectangle)m_Mark).Border.Width = (int)this.numWidth.Value;
                     break;
                 // Hollow shapes expose the width directly as BorderWidth and have no Border
                 // object.
@@ -187,7 +188,8 @@ namespace ImageGear.ART.Forms
                     ((ImGearARTHollowRectangle)m_Mark).BorderWidth = (int)this.numWidth.Value;
                     break;
 		case ImGearARTMarkType.Ellipse:
-                    ((ImGearARTEllipse)m_Mark).Border.Width = (int)this.numWidth.Value;
+                    if (((ImGearARTEllipse)m_Mark).Border != null)
+                        ((ImGearARTEllipse)m_Mark).Border.Width = (int)this.numWidth.Value;
                     break;
                 case ImGearARTMarkType.HollowEllipse:
                     ((ImGearARTHollowEllipse)m_Mark).BorderWidth = (int)this.numWidth.Value;
@@ -205,13 +207,15 @@ namespace ImageGear.ART.Forms
                     ((ImGearARTFreeLine)m_Mark).Width = (int)this.numWidth.Value;
                     break;
                 case ImGearARTMarkType.Polygon:
-                    ((ImGearARTPolygon)m_Mark).Border.Width = (int)this.numWidth.Value;
+                    if (((ImGearARTPolygon)m_Mark).Border != null)
+                        ((ImGearARTPolygon)m_Mark).Border.Width = (int)this.numWidth.Value;
                     break;
                 case ImGearARTMarkType.HollowPolygon:
                     ((ImGearARTHollowPolygon)m_Mark).BorderWidth = (int)this.numWidth.Value;
                     break;
                 case ImGearARTMarkType.Text:
-                    ((ImGearARTText)m_Mark).Border.Width = (int)this.numWidth.Value;
+                    if (((ImGearARTText)m_Mark).Border != null)
+                        ((ImGearARTText)m_Mark).Border.Width = (int)this.numWidth.Value;
                     break;
                 case ImGearARTMarkType.Ruler:
                     ((ImGearARTRuler)m_Mark).Width = (int)this.numWidth.Value;
@@ -223,7 +227,8 @@ namespace ImageGear.ART.Forms
                     ((ImGearARTProtractor)m_Mark).Width = (int)this.numWidth.Value;
                     break;
 		case ImGearARTMarkType.RichText:
-                    ((ImGearARTRichText)m_Mark).Border.Width = (int)this.numWidth.Value;
+                    if (((ImGearARTRichText)m_Mark).Border != null)
+                        ((ImGearARTRichText)m_Mark).Border.Width = (int)this.numWidth.Value;
                     break;
 		case ImGearARTMarkType.Point:
                     ((ImGearARTPoint)m_Mark).Width = (int)this.numWidth.Value;
@@ -235,7 +240,8 @@ namespace ImageGear.ART.Forms
                     ((ImGearARTImage)m_Mark).Width = (int)this.numWidth.Value;
                     break;
                 case ImGearARTMarkType.PopupText:
-                    ((ImGearARTPopupText)m_Mark).Border.Width = (int)this.numWidth.Value;
+                    if (((ImGearARTPopupText)m_Mark).Border != null)
+                        ((ImGearARTPopupText)m_Mark).Border.Width = (int)this.numWidth.Value;
                     break;
             }
             this.UpdateView();
@@ -822,8 +828,11 @@ namespace ImageGear.ART.Forms
                     {
                         // The border is reset to black (0, 0, 0). The button is then painted from
                         // the stored value so that it matches the mark.
-                        textMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
-                        btnColor1.BackColor = Color.FromArgb(textMark.Border.Color.Red, textMark.Border.Color.Green, textMark.Border.Color.Blue);
+                        if (textMark.Border != null)
+                        {
+                            textMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
+                            btnColor1.BackColor = Color.FromArgb(textMark.Border.Color.Red, textMark.Border.Color.Green, textMark.Border.Color.Blue);
+                        }
                     }
                     break;
                 case ImGearARTMarkType.Text:
@@ -837,8 +846,11 @@ namespace ImageGear.ART.Forms
                     }
                     else
                     {
-                        txtMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
-                        btnColor1.BackColor = Color.FromArgb(txtMark.Border.Color.Red, txtMark.Border.Color.Green, txtMark.Border.Color.Blue);
+                        if (txtMark.Border != null)
+                        {
+                            txtMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
+                            btnColor1.BackColor = Color.FromArgb(txtMark.Border.Color.Red, txtMark.Border.Color.Green, txtMark.Border.Color.Blue);
+                        }
                     }
                     break;
                 case ImGearARTMarkType.Rectangle:
@@ -852,8 +864,11 @@ namespace ImageGear.ART.Forms
                     }
                     else
                     {
-                        rectMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
-                        btnColor1.BackColor = Color.FromArgb(rectMark.Border.Color.Red, rectMark.Border.Color.Green, rectMark.Border.Color.Blue);
+                        if (rectMark.Border != null)
+                        {
+                            rectMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
+                            btnColor1.BackColor = Color.FromArgb(rectMark.Border.Color.Red, rectMark.Border.Color.Green, rectMark.Border.Color.Blue);
+                        }
                     }
                     break;
                 case ImGearARTMarkType.Ellipse:
@@ -867,8 +882,11 @@ namespace ImageGear.ART.Forms
                     }
                     else
                     {
-                        ellipseMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
-                        btnColor1.BackColor = Color.FromArgb(ellipseMark.Border.Color.Red, ellipseMark.Border.Color.Green, ellipseMark.Border.Color.Blue);
+                        if (ellipseMark.Border != null)
+                        {
+                            ellipseMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
+                            btnColor1.BackColor = Color.FromArgb(ellipseMark.Border.Color.Red, ellipseMark.Border.Color.Green, ellipseMark.Border.Color.Blue);
+                        }
                     }
                     break;
                 case ImGearARTMarkType.Polygon:
@@ -882,8 +900,11 @@ namespace ImageGear.ART.Forms
                     }
                     else
                     {
-                        polyMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
-                        btnColor1.BackColor = Color.FromArgb(polyMark.Border.Color.Red, polyMark.Border.Color.Green, polyMark.Border.Color.Blue);
+                        if (polyMark.Border != null)
+                        {
+                            polyMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
+                            btnColor1.BackColor = Color.FromArgb(polyMark.Border.Color.Red, polyMark.Border.Color.Green, polyMark.Border.Color.Blue);
+                        }
                     }
                     break;
                 case ImGearARTMarkType.Image:
@@ -897,8 +918,11 @@ namespace ImageGear.ART.Forms
                     }
                     else
                     {
-                        imgMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
-                        btnColor1.BackColor = Color.FromArgb(imgMark.Border.Color.Red, imgMark.Border.Color.Green, imgMark.Border.Color.Blue);
+                        if (imgMark.Border != null)
+                        {
+                            imgMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
+                            btnColor1.BackColor = Color.FromArgb(imgMark.Border.Color.Red, imgMark.Border.Color.Green, imgMark.Border.Color.Blue);
+                        }
                     }
                     break;
                 case ImGearARTMarkType.PopupText:
@@ -912,8 +936,11 @@ namespace ImageGear.ART.Forms
                     }
                     else
                     {
-                        popMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
-                        btnColor1.BackColor = Color.FromArgb(popMark.Border.Color.Red, popMark.Border.Color.Green, popMark.Border.Color.Blue);
+                        if (popMark.Border != null)
+                        {
+                            popMark.Border.Color = new ImGearRGBQuad(0, 0, 0);
+                            btnColor1.BackColor = Color.FromArgb(popMark.Border.Color.Red, popMark.Border.Color.Green, popMark.Border.Color.Blue);
+                        }
                     }
                     break;
                 // Difference, curve and poly-ruler marks change only the picker's enabled state
