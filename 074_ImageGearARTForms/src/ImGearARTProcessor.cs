@@ -155,8 +155,8 @@ namespace ImageGear.ART.Forms
 
             /// <summary>
             /// Shrinks a move delta so the moved rectangle stays in the image. With width 100,
-            /// Right 90 and dx 20, the offset puts Right at 70 and clamping leaves it there, so dx
-            /// becomes 70 - 90 = -20.
+            /// Right 90 and dx 20, the offset puts Right at 110 and clamping brings it to 100, so dx
+            /// becomes 100 - 90 = 10.
             /// </summary>
             public void Evaluate(IImGearRectangle rect, ref int dx, ref int dy)
             {
@@ -173,7 +173,7 @@ namespace ImageGear.ART.Forms
                     int initBottom = rect.Bottom;
 
                     // The rectangle passed in is offset in place, so callers see it changed.
-                    rect.Offset(-dx, -dy);
+                    rect.Offset(dx, dy);
                     IImGearRectangle minMaxRect = this.Evaluate(rect);
 
                     dx = (dx > 0) ? (minMaxRect.Right - initRight) : (minMaxRect.Left - initLeft);

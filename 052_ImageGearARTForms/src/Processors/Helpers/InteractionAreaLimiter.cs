@@ -79,7 +79,7 @@ namespace ImageGear.ART.Forms.Processors.Helpers
         }
         /// <summary>
         /// Limits a move by dx, dy so the rectangle stays inside the area, and writes the allowed
-        /// offsets back through the refs. The rectangle is expected to hold the position after the
+        /// offsets back through the refs. The rectangle is expected to hold the position before the
         /// move. A null rectangle leaves dx and dy untouched.
         /// </summary>
         internal void EvaluateRect(IImGearRectangle rect, ref int dx, ref int dy)
@@ -94,15 +94,15 @@ namespace ImageGear.ART.Forms.Processors.Helpers
                 int startRight = rect.Right;
                 int startBottom = rect.Bottom;
 
-                // Offsets the rectangle back by the delta. The rectangle is changed in place, so
+                // Offsets the rectangle by the delta. The rectangle is changed in place, so
                 // the caller must not depend on its position afterwards.
-                rect.Offset(-dx, -dy);
+                rect.Offset(dx, dy);
 
                 IImGearRectangle changeRect = Evaluate(rect);
 
                 // Measures the allowed shift on the edge that leads the move. Example: with
                 // startRight = 90, dx = 20 and an image width of 100, the clamped right edge lands
-                // 10 short, so dx becomes 10 - 20 = -10.
+                // at 100, so dx becomes 100 - 90 = 10.
                 dx = dx > 0 ? changeRect.Right - startRight : changeRect.Left - startLeft;
                 dy = dy > 0 ? changeRect.Bottom - startBottom : changeRect.Top - startTop;
             }
