@@ -65,9 +65,10 @@ namespace ImageGear.ART.Forms.Processors.MarkControllers
         }
       }
 
-      // Called a second time so the base logic runs again with the PointId just chosen; the first
-      // call only refreshes the cursor before the tip test.
-      base.ManageCursor(mark, mousePoint, markControllerData);
+      // Called a second time, unless the mouse is over the callout tip, so the base logic runs again
+      // for the body; the first call only refreshes the cursor before the tip test.
+      if (markAsCallout.Callout == null || markControllerData.PointId != 0)
+        base.ManageCursor(mark, mousePoint, markControllerData);
     }
 
     /// <summary>
