@@ -38,7 +38,7 @@ namespace ImageGear.ART.Forms.Processors.MarkControllers
 			{
 				// The file opens read-only and only the first page, index 0, is loaded; the stream
 				// closes once that page has been loaded.
-				using (System.IO.FileStream f = new System.IO.FileStream( openDlg.FileName, System.IO.FileMode.Open))
+				using (System.IO.FileStream f = new System.IO.FileStream( openDlg.FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read))
 				{
 					ImGearPage ImGearPage = ImGearFileFormats.LoadPage(f, 0);
 
