@@ -35,12 +35,12 @@ namespace ImageGear.ART.Forms.Processors.MarkControllers
 
 
         /// <summary>
-        /// Always allows creation, even with no points, because the size comes from a fixed default
+        /// Allows creation once a point is collected, because the size comes from a fixed default
         /// rather than a dragged rectangle.
         /// </summary>
         public override bool CanCreateMark( IEnumerable<ImGearPoint> points, ImGearARTFormsCreateMarkData createData )
         {
-            return true;
+            return ImGearARTFormsMarkController.ToArray( points ).Length > 0;
         }
 
 
