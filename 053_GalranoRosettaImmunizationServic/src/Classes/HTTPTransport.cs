@@ -84,7 +84,10 @@ namespace Galrano.Rosetta.ImmunizationService.Classes
 
             if (string.Compare(m_securityProtocolType, "SSL3", true) == 0)
             {
-                System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Ssl3;
+                System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Ssl3
+                    | System.Net.SecurityProtocolType.Tls12
+                    | System.Net.SecurityProtocolType.Tls11
+                    | System.Net.SecurityProtocolType.Tls;
             }
             else
             {
