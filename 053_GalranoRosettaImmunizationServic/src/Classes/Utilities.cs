@@ -18,7 +18,7 @@ namespace Galrano.Rosetta.ImmunizationService.Classes
         /// <returns>provider id inside database</returns>
         public static Guid? FindProviderInternalID(string importedID)
         {
-            if (string.IsNullOrEmpty(importedID) || !new GalraNo.Core.NGValue(importedID).IsGUID)
+            if (string.IsNullOrEmpty(importedID))
                 return Guid.Empty;
 
             DataAccess da = new DataAccess();
@@ -42,6 +42,8 @@ namespace Galrano.Rosetta.ImmunizationService.Classes
             else if (string.Compare(ImmunizationManager.registrySettings.ProviderIDOption,
                                     GalraNoIDOptionValue, true) == 0)
             {
+                if (!new GalraNo.Core.NGValue(importedID).IsGUID)
+                    return Guid.Empty;
                 return da.ValidateProviderID(importedID);
             }
 
