@@ -202,14 +202,14 @@ namespace GalraNo.Shared.Consent.Presenters
                 // permission.
                 consentDto.Permissions.Add(new HieConsentPermissionDto { DisplayName = "-- Select --" });
                 // Builds one permission per distinct key_name. Permission ends up as the last
-                // non-empty value in row order, whatever its category, so a DocConsentDisplayName
-                // value can also become the Permission. DisplayName is the non-empty
+                // non-empty value in row order among rows whose category is not
+                // DocConsentDisplayName, otherwise the DisplayName. DisplayName is the non-empty
                 // DocConsentDisplayName value if there is one, otherwise the key itself. Example:
                 // key "K" with rows (DocConsentDisplayName, "Opt in") then (other, "OI") gives
                 // Permission "OI" and DisplayName "Opt in".
                 foreach(var group in list.GroupBy(d => d.Key))
                 {
-                    string value = group.Key;
+                    string value = null;
                     string alt = group.Key;
                     foreach (var g in group)
                     {
@@ -217,7 +217,7 @@ namespace GalraNo.Shared.Consent.Presenters
                         {
                             alt = g.Value;
                         }
-                        if (!string.IsNullOrEmpty(g.Value))
+                        else if (!string.IsNullOrEmpty(g.Value))
                         {
                             value = g.Value;
                         }
@@ -225,7 +225,7 @@ namespace GalraNo.Shared.Consent.Presenters
 
                     HieConsentPermissionDto dto = new HieConsentPermissionDto 
                     {
-                        Permission = value,
+                        Permission = value ?? alt,
                         DisplayName = alt,
                         PolicyId = consentDto.PolicyId
                     };
