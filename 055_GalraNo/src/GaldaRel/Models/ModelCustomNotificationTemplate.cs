@@ -411,7 +411,9 @@ namespace GalraNo.GaldaRel.Models
 
         private void m_Presenter_OnTemplateAddedFromTemplate(ICustomNotificationTemplate[] template)
         {
-            // An empty array goes on to template[0], which throws IndexOutOfRangeException.
+            // An empty selection is ignored silently.
+            if (template.Length == 0)
+                return;
             if (template.Length > 1)
             {
                 m_Presenter.ShowMessage("Please select one template at a time.");
