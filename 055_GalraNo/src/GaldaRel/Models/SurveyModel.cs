@@ -33,6 +33,7 @@ namespace GalraNo.GaldaRel.Models
                 }
                 catch (Exception)
                 {
+                    throw;
                 }                
 
                 // Invoke on a null field throws NullReferenceException, so
