@@ -417,6 +417,7 @@ namespace GalraNo.NextMD.Models
             {
                 _sortDirection = ListSortDirection.Ascending;
                 _sortProperty = null;
+                _isSorted = false;
             }
 
             /// <remarks>
