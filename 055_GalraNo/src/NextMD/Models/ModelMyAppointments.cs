@@ -145,8 +145,8 @@ namespace GalraNo.NextMD.Models
         }
 
         /// <summary>
-        /// On success, reloads with only includePastAppt. Unlike loadAppointment, it applies no
-        /// cancelled, practice or owner filter and no sort. On failure nothing is shown or
+        /// On success, reloads through loadAppointment with the current page settings, so the
+        /// cancelled, practice and owner filters and the sort apply. On failure nothing is shown or
         /// reloaded.
         /// </summary>
         private void m_Presenter_OnAppointmentDeleted(EPMAppointment[] appointments, bool includePastAppt)
@@ -158,8 +158,7 @@ namespace GalraNo.NextMD.Models
 
                 m_Presenter.ShowMessage("Selected appointments had been deleted");
                 //re-load from DB Appointments,which had been not deleted
-                m_Appointments = new List<EPMAppointment>(mgr.GetBookedAppointments(m_PersonId, includePastAppt));
-                m_Presenter.AppointmentList = m_Appointments.ToArray();
+                loadAppointment(m_Presenter.Settings);
             }
         }
 
