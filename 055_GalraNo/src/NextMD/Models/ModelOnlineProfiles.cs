@@ -153,6 +153,8 @@ namespace GalraNo.NextMD.Models
 			//find the node by objectId, child nodes are guaranteed to have the specified objectId 
 
 			NextMDRoutingNode newNode = FindChildById (node, user.NodeObjectId);
+			if (newNode == null)
+				return;
 			newNode.IsDeleted = true;
 			m_IsDirty = true;
 			m_Presenter.CurrentStatus = m_IsDirty ? "There are unsaved changes" : "Ready";
@@ -164,9 +166,9 @@ namespace GalraNo.NextMD.Models
 				return;
 			List<NextMDRoutingNode> newNodes = new List<NextMDRoutingNode> ();
 
-			// Checks the user's name against top-level profiles, not against the node's existing
-			// children.
-			if (FindRuleByNameAndType (user) == false) {
+			// Checks the user against the node's existing active children, not against top-level
+			// profiles.
+			if (FindChildById (node, user.NodeObjectId) == null) {
 				newNodes.Add (user);
 			}
 			if (newNodes.Count > 0) {
