@@ -359,9 +359,8 @@ namespace GalraNo.NextMD.Models
             this.m_BreadCrumbNodes.Add(rule);
             m_Presenter.BreadCrumbNodes = this.m_BreadCrumbNodes.ToArray();
 
-            // Every enrollment rule is listed here, the root included, with no filter for deleted
-            // entries.
-            m_Presenter.UsersAndGroups = this.m_EnrollRules.ToArray();
+            // Every live enrollment rule is listed here, with the root left out.
+            m_Presenter.UsersAndGroups = this.m_EnrollRules.FindAll(q => !q.IsDeleted && q.NodeType != NextMDRoutingNodeTypes.EnrollTop).ToArray();
 
         }
         /// <summary>
@@ -495,7 +494,7 @@ namespace GalraNo.NextMD.Models
             else if (rules[0].NodeType == NextMDRoutingNodeTypes.Location)
             {
                 m_Presenter.CurrentNode = newRulesList[0];
-                m_Presenter.LocationNodes = FindRulesByParentAndType(rules[0].ParentId, NextMDRoutingNodeTypes.Location);
+                m_Presenter.LocationNodes = FindRulesByParentAndType(rules[0].ParentId, NextMDRoutingNodeTypes.Location, rules[0].MessageCategory == MessageCategories.ApptCancellation);
             }
             else if (newRulesList[0].MessageCategory == MessageCategories.PatientInitiatedEnrollment)
             {
@@ -585,7 +584,7 @@ namespace GalraNo.NextMD.Models
             {
                 // The refreshed location view lists every live child of the parent, not only
                 // Location nodes.
-                m_Presenter.LocationNodes = FindRulesByParent(rules[0].ParentId);
+                m_Presenter.LocationNodes = FindRulesByParent(rules[0].ParentId, rules[0].MessageCategory == MessageCategories.ApptCancellation);
             }
 
             m_HierarchyNodes = ReturnHierarchyNodes(m_Rules);
@@ -1375,7 +1374,8 @@ namespace GalraNo.NextMD.Models
                         {
                             dict[node.ParentId].ChildNodes = new List<NextMDRoutingNode>();
                         }
-                        dict[node.ParentId].ChildNodes.Add(node);
+                        if (!dict[node.ParentId].ChildNodes.Contains(node))
+                            dict[node.ParentId].ChildNodes.Add(node);
                         node.Parent = dict[node.ParentId];
                     }
                 }
@@ -1410,7 +1410,8 @@ namespace GalraNo.NextMD.Models
                     {
                         dict[node.ParentId].ChildNodes = new List<NextMDRoutingNode>();
                     }
-                    dict[node.ParentId].ChildNodes.Add(node);
+                    if (!dict[node.ParentId].ChildNodes.Contains(node))
+                        dict[node.ParentId].ChildNodes.Add(node);
                     node.Parent = dict[node.ParentId];
                 }
             }
