@@ -219,12 +219,12 @@ namespace GalraNo.NextMD.Models
 				// Example: a filter of " 03/14 " becomes "03/14" and matches a visit on 03/14/2015
 				// through the MM/dd/yyyy text.
 				var searchFilter = CurrentFilter.ToLower().Trim() ;
-				// This is an inner join: an item whose EncounterId matches no encounter is dropped
-				// whenever a filter is set. It also assumes every item implements
+				// This is a left join: an item whose EncounterId matches no encounter can still
+				// match by name. It also assumes every item implements
 				// IEmrPatientDocument.
 				var filteredDocuments = (from doc in m_AlDocuments
-							  join enc in m_Encounters on  ((IEmrPatientDocument)doc).EncounterId equals enc.Id
-							  where doc.Name.ToLower().Contains(searchFilter) || enc.EncounterDateTime.ToString("MM/dd/yyyy").Contains(searchFilter) select doc).ToArray();
+							  from enc in m_Encounters.Where(enc => ((IEmrPatientDocument)doc).EncounterId == enc.Id).DefaultIfEmpty()
+							  where doc.Name.ToLower().Contains(searchFilter) || (enc != null && enc.EncounterDateTime.ToString("MM/dd/yyyy").Contains(searchFilter)) select doc).ToArray();
 				return filteredDocuments;
 			}
 		}
