@@ -91,6 +91,7 @@ namespace GalraNo.Hie.Discrete.UI.Controls
             // The tab is disabled as well as hidden, because HasActiveTab and the loop below look
             // only at Enabled.
             ultraTabControlView.Controls[reconType.ToString()].Enabled = false;
+            ((UltraTabPageControl)ultraTabControlView.Controls[reconType.ToString()]).Tab.Enabled = false;
             ultraTabControlView.Controls[reconType.ToString()].Hide();
 
             // find next tab that needs to be displayed
@@ -271,6 +272,7 @@ namespace GalraNo.Hie.Discrete.UI.Controls
             {
                 sTab.Show();
                 sTab.Enabled = true;
+                sTab.Tab.Enabled = true;
                 // The first tab that gets shown becomes the default selection; later matches leave
                 // it as it is.
                 if (selectedTab == null)
