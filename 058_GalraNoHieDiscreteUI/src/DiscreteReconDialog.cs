@@ -1025,9 +1025,9 @@ namespace GalraNo.Hie.Discrete.UI
             if (display != null)
             {
                 column.Header.Caption = display.Name ?? property.Name;
-                // The Display order becomes the column's visible position. Columns without a
-                // DisplayAttribute keep the caption and position the grid gave them.
-                column.Header.VisiblePosition = display.Order;
+                // The Display order, where one is set, becomes the column's visible position. Columns
+                // without a DisplayAttribute keep the caption and position the grid gave them.
+                column.Header.VisiblePosition = display.GetOrder() ?? column.Header.VisiblePosition;
             }
             var hint = property.GetCustomAttributes(typeof(UIHintAttribute), false).FirstOrDefault() as UIHintAttribute;
             if (hint == null) return;
@@ -1081,14 +1081,13 @@ namespace GalraNo.Hie.Discrete.UI
 			notePad.Start();
 			// Notepad must finish starting before its Edit child window exists to receive text.
 			notePad.WaitForInputIdle();
-			// The window is taken from the first process named notepad, not from the instance
-			// started above.
+			// The window is taken from the instance started above.
 			prs = Process.GetProcessesByName("notepad");
 			if (prs.Length <= 0)
 				return;
 			if (!(prs[0] is Process))
 				return;
-			IntPtr editHwnd = FindWindowEx(prs[0].MainWindowHandle, new IntPtr(0), "Edit", null);
+			IntPtr editHwnd = FindWindowEx(notePad.MainWindowHandle, new IntPtr(0), "Edit", null);
 
 			//sending message
 			SendMessage(editHwnd, 0x000C, 0, value);
