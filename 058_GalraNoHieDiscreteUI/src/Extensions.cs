@@ -27,9 +27,9 @@ namespace GalraNo.Hie.Discrete.UI
                 var display = displayAttribute as DisplayAttribute;
                 // Falls back to the property name when the attribute gives no Name.
                 column.Header.Caption = display == null ? property.Name : display.Name ?? property.Name;
-                // The visible position comes straight from Order; with no Order set on the
-                // attribute, reading it will throw.
-                column.Header.VisiblePosition = display == null ? 0 : display.Order;
+                // The visible position comes from Order; with no Order set on the
+                // attribute, it falls back to 0.
+                column.Header.VisiblePosition = display == null ? 0 : display.GetOrder() ?? 0;
             }
 
             var uiHint = property.GetCustomAttributes(typeof(UIHintAttribute), false).FirstOrDefault();
@@ -65,9 +65,9 @@ namespace GalraNo.Hie.Discrete.UI
         {
             if (grid.DisplayLayout.Bands.Count > 0)
             {
-                // The enumerator yields group-by rows, so the check below skips every row it
+                // The enumerator yields data rows, so the check below keeps every row it
                 // returns.
-                foreach (UltraGridRow row in grid.DisplayLayout.Bands[0].GetRowEnumerator(GridRowType.GroupByRow))
+                foreach (UltraGridRow row in grid.DisplayLayout.Bands[0].GetRowEnumerator(GridRowType.DataRow))
                 {
                     if (!row.IsGroupByRow)
                     {
