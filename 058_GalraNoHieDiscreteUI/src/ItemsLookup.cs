@@ -72,6 +72,7 @@ namespace GalraNo.Hie.Discrete.UI
             worker.BeginInvoke(txtSearchTerm.Text.Trim(), completedCallback, null);
         }
 
+        [SuppressMessage("Microsoft.Design", "CA1031:DoNotCatchGeneralExceptionTypes", Justification = "Callback runs on a thread-pool thread where nothing else catches")]
         private void LookupCallback(IAsyncResult ar)
         {
             // The flag is cleared before the staleness check. When two searches overlap, the first
@@ -79,6 +80,8 @@ namespace GalraNo.Hie.Discrete.UI
             // filters stale results.
             searchInProgress = false;
 
+            try
+            {
             // Retrieve the delegate.
             var result = (AsyncResult)ar;
             var caller = (LookupTaskWorkerDelegate)result.AsyncDelegate;
@@ -98,6 +101,11 @@ namespace GalraNo.Hie.Discrete.UI
             if (vocab.Item2 != null && !searchInProgress && !refresh)
             {
                 RebindGrid(vocab.Item2);
+            }
+            }
+            catch (Exception)
+            {
+                // A failed lookup or a form closed before the callback leaves the grid as it is.
             }
         }
 
@@ -159,7 +167,7 @@ namespace GalraNo.Hie.Discrete.UI
             // A medication counts as out of date when none of its codes is RxNorm, or when any NDC
             // code is shorter than 11 characters. For example, a 10-character NDC with no RxNorm
             // code shows the warning.
-            bool isEntityCodeOutOfDate = (entity is Medication) && (entity.CodedValues.All(cv => cv.CodeSystem != Constants.RxNormOid) || (entity.CodedValues.Any(cv => cv.CodeSystem == Constants.NdcOid && cv.Code.Length < 11)));
+            bool isEntityCodeOutOfDate = (entity is Medication) && (entity.CodedValues == null || entity.CodedValues.All(cv => cv.CodeSystem != Constants.RxNormOid) || (entity.CodedValues.Any(cv => cv.CodeSystem == Constants.NdcOid && cv.Code.Length < 11)));
             if (isEntityCodeOutOfDate)
             {
                 lblOutdataedDataset.Visible = true; //Display text that indicates if the dataset is outdated
