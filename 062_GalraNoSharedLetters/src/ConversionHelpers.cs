@@ -138,21 +138,31 @@ namespace GalraNo.Shared.Letters
                     foreach (var token in letter.AliasTokenTable)
                     {
                         object result = 0;
-                        using (var conn = new SqlConnection(_dbClient.ConnectionString))
+                        try
                         {
-                            conn.Open();
-                            sqlUpdateAdapter.SelectCommand = new SqlCommand("select field_number from repos_field where column_alias = @column_alias", conn);
-                            // A null token is sent as an empty string rather than DBNull, so the
-                            // lookup returns no row instead of failing on a missing parameter
-                            // value.
-                            sqlUpdateAdapter.SelectCommand.Parameters.AddWithValue("@column_alias", token.Token ?? string.Empty);
+                            using (var conn = new SqlConnection(_dbClient.ConnectionString))
+                            {
+                                conn.Open();
+                                sqlUpdateAdapter.SelectCommand = new SqlCommand("select field_number from repos_field where column_alias = @column_alias", conn);
+                                // A null token is sent as an empty string rather than DBNull, so the
+                                // lookup returns no row instead of failing on a missing parameter
+                                // value.
+                                sqlUpdateAdapter.SelectCommand.Parameters.AddWithValue("@column_alias", token.Token ?? string.Empty);
 
-                            result = sqlUpdateAdapter.SelectCommand.ExecuteScalar();
+                                result = sqlUpdateAdapter.SelectCommand.ExecuteScalar();
+                            }
+                        }
+                        catch (Exception e)
+                        {
+                            _Errors.AppendLine("Letter '" + letter.Name + "' in Practice #" + letter.PracticeID + " --- Error reading from repos_field.");
+                            _Errors.AppendLine(e.ToString());
+                            continue;
                         }
 
                         // ExecuteScalar returns null when no repos_field has this alias. Such a
-                        // token is skipped, and no panel is created for it.
-                        if (result != null)
+                        // token is skipped, and no panel is created for it. A NULL field_number
+                        // is skipped in the same way.
+                        if (result != null && result != DBNull.Value)
                         {
                             id = Convert.ToInt32(result);
         
