@@ -94,5 +94,18 @@ namespace GalraNo.EMR.Screens.Tests
 
             Assert.False(valid);
         }
+
+        [Fact]
+        public void SignatureRecheckedAgainstAChangedDocumentIsNotValid()
+        {
+            byte[] document = Encoding.UTF8.GetBytes("Chest X-ray: no acute findings.");
+            AddSignature(document);
+            byte[] changed = Encoding.UTF8.GetBytes("Chest X-ray: fracture.");
+
+            bool valid = UiDriver.Run(() => new GalraNo.ESig(m_DocumentId, 1, User, GalraNo.ESig.enumDocumentType.document, document).ValidateHashData(0, changed),
+                form => form.Close());
+
+            Assert.False(valid);
+        }
     }
 }
