@@ -149,5 +149,20 @@ namespace GalraNo.Hie.Gateway.Tests
             Assert.False(checker.CheckHieConsentPolicyTableSanity());
             Assert.Equal(new[] { "13001", "13002" }, checker.BadPolicyList.Where(p => p.EnterpriseId == Enterprise).Select(p => p.RuleId).OrderBy(r => r));
         }
+
+        [Fact]
+        public void PermissionIsTheValueRowWhenTheDisplayNameRowComesAfterIt()
+        {
+            using (DatabaseClient db = Database.Open())
+            {
+                foreach (var row in new[] { Tuple.Create("DocConsentValueCode", "Y"), Tuple.Create("DocConsentDisplayName", "Opt in") })
+                    db.ExecuteNonQuery("INSERT INTO hie_consent_policy_detail (rule_id, key_name, category, value) VALUES (@r, @k, @c, @v)",
+                        new SmartParam("@r", 13001), new SmartParam("@k", "OPTIN"), new SmartParam("@c", row.Item1), new SmartParam("@v", row.Item2));
+            }
+
+            Assert.True(Configuration(Practice, Guid.NewGuid()).LoadAvailablePolicies(Rhio.ToString()));
+            HieConsentPermissionDto optIn = AvailablePolicies.Single(p => p.PolicyId == 13001).Permissions.Single(p => p.DisplayName == "Opt in");
+            Assert.Equal("Y", optIn.Permission);
+        }
     }
 }
