@@ -160,5 +160,30 @@ namespace GalraNo.PatientPortal.Models.Tests
             // An appointment of another practice is not cancelled.
             Assert.False(model.CancelAppointment("TST-APPT-X", "TST-RSN-1", "TST-EMR-USER"));
         }
+
+        [Fact]
+        public void AddingACancellationLocationListsItAndKeepsTheFallbackLocationsOnce()
+        {
+            Location("TST-LOC-1", "Main Office", true);
+            var presenter = new Mock<IPresenterRoutingRulesApts>();
+            GaldaRelRoutingNode cancelTop = null;
+            List<GaldaRelRoutingNode> cancelTrees = null;
+            GaldaRelRoutingNode[] locations = null;
+            presenter.SetupSet(p => p.CancelTopNode = It.IsAny<GaldaRelRoutingNode>()).Callback<GaldaRelRoutingNode>(n => cancelTop = n);
+            presenter.SetupSet(p => p.ApptCancelationNodes = It.IsAny<List<GaldaRelRoutingNode>>()).Callback<List<GaldaRelRoutingNode>>(n => cancelTrees = n);
+            presenter.SetupSet(p => p.LocationNodes = It.IsAny<GaldaRelRoutingNode[]>()).Callback<GaldaRelRoutingNode[]>(n => locations = n);
+            GaldaRelSessionGlobals s = session;
+            new ModelRoutingRulesAppointments(presenter.Object, ref s);
+
+            var added = new GaldaRelRoutingNode
+            {
+                Id = Guid.NewGuid().ToString(), Name = "Main Office", NodeObjectId = "TST-LOC-1", NodeType = GaldaRelRoutingNodeTypes.Location,
+                MessageCategory = MessageCategories.ApptCancellation, ParentId = cancelTop.Id, NxPracticeId = Practice
+            };
+            presenter.Raise(p => p.OnRoutingNodeAdded += null, (object)new[] { added });
+
+            Assert.Equal(added.Id, Assert.Single(locations).Id);
+            Assert.Single(cancelTrees.Single(n => n.NodeType == GaldaRelRoutingNodeTypes.CancelFallBack).ChildNodes);
+        }
     }
 }
