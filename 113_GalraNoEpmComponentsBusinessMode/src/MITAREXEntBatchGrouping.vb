@@ -737,8 +737,7 @@ L1:
     End Function
 
     Public Function LoadSingleEntGrp(Optional ByVal sBatchGroupingDate As String = vbNullString, Optional ByVal sBatchGroupingNbr As String = vbNullString) As MITAREXEntBatchGrouping
-        LoadSingleEntGrp(sBatchGroupingDate, sBatchGroupingNbr, True)
-        LoadSingleEntGrp = Me
+        Return LoadSingleEntGrp(sBatchGroupingDate, sBatchGroupingNbr, True)
     End Function
 
     ''' <summary>
@@ -807,7 +806,7 @@ L1:
         ' and order.
         sSQLCols = New Object() {"ent_batch_date + ent_batch_nbr", "ent_batch_date", "ent_batch_nbr", "description", "def_tracking_desc_40", "def_tran_date", "enterprise_id", "def_adjudication_date", "bbp_post_ind", "row_timestamp", "ent_batch_nbr"} 'PL-1151
 
-        For lIdx = 1 To UBound(sPropList)
+        For lIdx = 0 To UBound(sPropList)
             oProp = New MITAREXProperty
             oProp.Name = sPropList(lIdx)
             oProp.SQLColumn = sSQLCols(lIdx)
