@@ -98,8 +98,8 @@ ErrHandler:
                         ' Navigation relies on each object's Index string matching its position in
                         ' the collection. Remove renumbers the objects to keep this true.
                         If CInt(Current.Index) > 1 Then
-                            Previous = mcolEntBatchGroupings.Item(CInt(Current.Index) - 1)
-                            Current = mcolEntBatchGroupings.Item(CInt(Current.Index) - 1)
+                            Previous = mcolEntBatchGroupings.Item(CInt(Current.Index) - 2)
+                            Current = mcolEntBatchGroupings.Item(CInt(Current.Index) - 2)
                         Else
                             Previous = Nothing
                         End If
@@ -125,8 +125,8 @@ ErrHandler:
                     If Not Current Is Nothing Then
                         ' At the end, Next_ returns Nothing and leaves Current unchanged.
                         If CInt(Current.Index) < Count Then
-                            Next_ = mcolEntBatchGroupings.Item(CInt(Current.Index) + 1)
-                            Current = mcolEntBatchGroupings.Item(CInt(Current.Index) + 1)
+                            Next_ = mcolEntBatchGroupings.Item(CInt(Current.Index))
+                            Current = mcolEntBatchGroupings.Item(CInt(Current.Index))
                         Else
                             Next_ = Nothing
                         End If
@@ -150,8 +150,8 @@ ErrHandler:
             If Not mcolEntBatchGroupings Is Nothing Then
                 If Count > 0 Then
                     ' Reading Last also moves Current to the last object.
-                    Last = mcolEntBatchGroupings.Item(Count)
-                    Current = mcolEntBatchGroupings.Item(Count)
+                    Last = mcolEntBatchGroupings.Item(Count - 1)
+                    Current = mcolEntBatchGroupings.Item(Count - 1)
                 Else
                     Last = Nothing
                 End If
@@ -193,7 +193,8 @@ ErrHandler:
         ' instead of a duplicate being added.
         If Err.Number = 457 Then
             objNew = mcolEntBatchGroupings(sKey)
-            Resume Next
+            Add = objNew
+            Resume Proc_Exit
         End If
 
         gcMisc.MMErrorMsg(Err, TypeName(Me), "Add")
@@ -364,11 +365,11 @@ ErrHandler:
     End Function
 
     Public Function Load(Optional ByVal sBatchGroupingDate As String = Nothing, Optional ByVal sBatchGroupingNbr As String = Nothing) As Boolean
-        Load(sBatchGroupingDate, sBatchGroupingNbr, True, True, False)
+        Return Load(sBatchGroupingDate, sBatchGroupingNbr, True, True, False)
     End Function
 
     Public Function Load(ByVal batchGroupingDate As String, ByVal batchGroupingNbr As String, ByVal loadBatchGroups As Boolean, ByVal loadMemberBatchList As Boolean) As Boolean
-        Load(batchGroupingDate, batchGroupingNbr, loadBatchGroups, loadMemberBatchList, False)
+        Return Load(batchGroupingDate, batchGroupingNbr, loadBatchGroups, loadMemberBatchList, False)
     End Function
 
     Public Function Remove(ByVal vValue As Object) As Boolean
@@ -381,7 +382,7 @@ ErrHandler:
         If mcolEntBatchGroupings.Count > 0 Then
 
             'Move Current Off The Object Before Removing It From Collection
-            Current = Next_
+            If Current Is Item(vValue) Then Current = Next_
 
             ' Only Short positions and String keys are handled. Any other key type removes nothing
             ' and still returns True.
@@ -400,8 +401,8 @@ ErrHandler:
             ' Objects after the removed position get their Index renumbered so that Previous and
             ' Next_ stay aligned with positions.
             If lItemIndex Then
-                For i = lItemIndex To (Count - 1) Step 1
-                    Item(i).Index = CStr(i)
+                For i = lItemIndex - 1 To Count - 1 Step 1
+                    Item(i).Index = CStr(i + 1)
                 Next i
             End If
         End If
