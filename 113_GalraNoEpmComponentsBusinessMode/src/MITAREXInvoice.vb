@@ -375,6 +375,8 @@ ErrorHandler:
             End If
             Exit Property
 ErrorHandler:
+            gsErrorMessage = gsErrorMessage & vbCrLf & Err.Description & ":  " & TypeName(Me) & ".PracticeID"
+            PracticeID = ""
         End Get
     End Property
 
