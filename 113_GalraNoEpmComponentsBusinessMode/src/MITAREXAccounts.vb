@@ -61,9 +61,9 @@ Public Class MITAREXAccounts
         Get
             If mcolAccounts Is Nothing = False Then
                 If Count > 0 Then
-                    If Not mobjCurrent Is mcolAccounts.Item(CInt(Count)) Then
-                        Last = mcolAccounts.Item(CInt(Count))
-                        mobjCurrent = mcolAccounts.Item(CInt(Count))
+                    If Not mobjCurrent Is mcolAccounts.Item(CInt(Count) - 1) Then
+                        Last = mcolAccounts.Item(CInt(Count) - 1)
+                        mobjCurrent = mcolAccounts.Item(CInt(Count) - 1)
                     Else
                         Last = Nothing
                     End If

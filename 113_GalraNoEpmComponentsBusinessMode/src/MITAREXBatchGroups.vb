@@ -160,8 +160,8 @@ error_Renamed:
 		Get
 			If Not mcolBatchGroups Is Nothing Then
 				If Count > 0 Then
-					Last = mcolBatchGroups.Item(Count)
-					Current = mcolBatchGroups.Item(Count)
+					Last = mcolBatchGroups.Item(Count - 1)
+					Current = mcolBatchGroups.Item(Count - 1)
 				Else
 					Last = Nothing
 				End If

@@ -227,8 +227,8 @@ tryByString:
         Get
             If Not mcolBatches Is Nothing Then
                 If Count > 0 Then
-                    Last = mcolBatches.Item(Count)
-                    Current = mcolBatches(Count)
+                    Last = mcolBatches.Item(Count - 1)
+                    Current = mcolBatches(Count - 1)
                 Else
                     Last = Nothing
                 End If

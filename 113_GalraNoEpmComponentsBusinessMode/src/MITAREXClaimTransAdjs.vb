@@ -287,9 +287,9 @@ ErrHandler:
 				If Count > 0 Then
 					'UPGRADE_WARNING: Couldn't resolve default property of object mcolClaimTransAdjustments().Key. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					'UPGRADE_WARNING: Couldn't resolve default property of object mcolClaimTransAdjustments(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    Last = mcolClaimTransAdjustments.Item(Count)
+                    Last = mcolClaimTransAdjustments.Item(Count - 1)
                     'UPGRADE_WARNING: Couldn't resolve default property of object mcolClaimTransAdjustments(Count). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    Current = mcolClaimTransAdjustments.Item(Count)
+                    Current = mcolClaimTransAdjustments.Item(Count - 1)
 					' Index now points at the last entry, so a following Next_ returns Nothing.
 					Index = Count
 				End If

@@ -168,9 +168,9 @@ DeclError:
         Get
             If mcolEncounters Is Nothing = False Then
                 If Count2 > 0 Then
-                    If Current.Equals(mcolEncounters(Count2)) = False Then
-                        Last = CType(mcolEncounters(Count2), MITAREXEncounter)
-                        mobjCurrent = CType(mcolEncounters(Count2), MITAREXEncounter)
+                    If Current.Equals(mcolEncounters(Count2 - 1)) = False Then
+                        Last = CType(mcolEncounters(Count2 - 1), MITAREXEncounter)
+                        mobjCurrent = CType(mcolEncounters(Count2 - 1), MITAREXEncounter)
                     Else
                         Last = Nothing
                     End If

@@ -159,10 +159,10 @@ InvalidInsert:
         Last = Nothing
       Else
         If Count2 > 0 Then
-          If Not Current.Equals(mcolInvoices.Item(Count2)) Then
+          If Not Current.Equals(mcolInvoices.Item(Count2 - 1)) Then
 
-            Last = CType(mcolInvoices.Item(Count2), MITAREXInvoice)
-            mobjCurrent = CType(mcolInvoices.Item(Count2), MITAREXInvoice)
+            Last = CType(mcolInvoices.Item(Count2 - 1), MITAREXInvoice)
+            mobjCurrent = CType(mcolInvoices.Item(Count2 - 1), MITAREXInvoice)
           Else
             Last = Nothing
           End If
@@ -221,7 +221,7 @@ InvalidInsert:
       Else
         If Count2 > 0 Then
           If Not Current Is Nothing Then
-            If Current.Index > 1 Then
+            If Current.Index > 0 Then
               Previous = CType(mcolInvoices.Item(Current.Index - 1), MITAREXInvoice)
               Current = CType(mcolInvoices.Item(Current.Index - 1), MITAREXInvoice)
             Else
@@ -468,7 +468,7 @@ ErrorHandler:
       End If
 
       ' Renumbers the invoices after the removed one so each Index matches its new position.
-      If iIndex Then
+      If iIndex >= 0 Then
         For iTmpIndex = iIndex To Count2 - 1
           Item(CShort(iTmpIndex)).Index = CShort(iTmpIndex)
         Next iTmpIndex
