@@ -505,7 +505,7 @@ PROC_ERR:
             .Table = "payer_mstr pm "
             'colums
             .Columns = "pm.include_tax_charges_claims_ind "
-            .Where = "WHERE pm.payer_id= '" & Replace(PayerID, "'", "''") & "' "
+            .Where = "WHERE pm.payer_id= '" & Replace(sPayerID, "'", "''") & "' "
         End With
         eError = gcMisc.Process(gcODBC.DBLoadArray(cTrans, asSQLData, iRows, iCols))
         '******************************************************************************
