@@ -286,6 +286,7 @@ Partial Public Class MITAREXManagedCare
                                                 objCharge.PatientAmount = objCharge.Amount
                                             Else
                                                 objCharge.COB2Amount = objCharge.Amount
+                                                objCharge.PatientAmount = 0
                                             End If
                                         Else
                                             objCharge.COB2Amount = 0
