@@ -210,12 +210,12 @@ CleanUp:
         End If
         recalcResults.AddRange(financialManager.RecalculateEncounters(encounterIDs, True, sPayerId, bEncChangePayer))
         ' Callers pass their line-item authorization flag here. When it is True, only results
-        ' that have a contract are kept; otherwise only contract-missing results are kept. All
-        ' other results are dropped, so the caller sees only the filtered subset.
+        ' that have a contract are kept; otherwise only contract-missing and failed results are
+        ' kept. All other results are dropped, so the caller sees only the filtered subset.
         If bEncChange Then
             Return recalcResults.FindAll(Function(x) x.IsContractMissing() = False)
         End If
-        Return recalcResults.FindAll(Function(x) x.IsContractMissing() = True)
+        Return recalcResults.FindAll(Function(x) x.IsContractMissing() = True OrElse x.Failure)
     End Function
 
     '**********************************************************************************
