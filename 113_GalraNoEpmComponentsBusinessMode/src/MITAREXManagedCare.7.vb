@@ -85,7 +85,7 @@ Partial Public Class MITAREXManagedCare
 		Else
 			sAltCPT4 = sCPT4
 			For iAltCPT4 = 1 To UBound(masAltCPT4s, 2)
-				If Trim(masAltCPT4s(2, iAltCPT4)) = Charge.SIM Then
+				If Trim(masAltCPT4s(2, iAltCPT4)) = Trim(sCPT4) Then
 					sAltCPT4 = Trim(masAltCPT4s(3, iAltCPT4))
 					Exit For
 				End If
@@ -215,6 +215,7 @@ Partial Public Class MITAREXManagedCare
 									' the collection count.
 									If bDiagExists Then
 										lEncDiagsCounter = Charge.Parent.Diagnoses.Count
+										objDiag = Nothing
 										If objDiag Is Nothing Then
 											objDiag = New MITAREXDiagnosis
 										End If
