@@ -303,6 +303,7 @@ PccCDRetValue:
 PccCD:
         gcMisc.MMErrorMsg(Err(), TypeName(Me), "CalculateDetail")
         gsErrorMessage = gsErrorMessage & vbCrLf & Err.Description & ":  " & TypeName(Me) & ".CalculateDetail"
+        nRetVal = 0
 EndSub:
         GoTo PccCDRetValue
     End Function
