@@ -62,6 +62,7 @@ Partial Public Class MITAREXManagedCare
       gcODBC.ShowDBMousePointer = False
       mbAutoAdjusted = False
       mbAutoSlidingFee = False
+      mbAutoPatResp = False
       Dim iReturn As Short
       iReturn = -1
       Dim sEncounterID As String
