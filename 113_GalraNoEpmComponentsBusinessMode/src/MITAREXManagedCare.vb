@@ -700,7 +700,7 @@ L1:
 
 
 #End Region
-    Public Function CheckPersonPayerInfo(ByVal sPayerID As String, ByVal sPersonID As String, ByVal bAuth As Boolean, ByVal sPersonPayerID As String) As Boolean
+    Public Function CheckPersonPayerInfo(ByVal sPayerID As String, ByVal sPersonID As String, ByRef bAuth As Boolean, ByVal sPersonPayerID As String) As Boolean
         ' *****************************************************************************
         ' Subroutine:		CheckPersonPayerInfo ()
 
