@@ -283,9 +283,9 @@ ErrorHandler:
 
 	Private Function GetContractException(ByRef sLoc As String, ByRef sPayer As String, ByRef sRenderingID As String, ByRef sCPT4ID As String, ByRef sServiceDate As String, ByRef vAllowedAmtPar As Object, ByRef vReimbursedAmtPar As Object, ByRef vReimbursedAmtNonPar As Object, ByRef vPercentNonpar As Object, ByRef vCoPayAmt As Object, ByRef sRefInd As String, ByRef sAuthInd As String, ByRef vPercentPar As Object, ByRef vPercentCo As Object, ByRef sBaseContract As String, ByRef sExcID As String) As Boolean
 
-		' Any runtime error jumps to Cleanup and returns False, unless the detail row was already
+		' Any runtime error is logged and returns False, unless the detail row was already
 		' read.
-		On Error GoTo Cleanup
+		On Error GoTo ErrorHandler
 
 		Dim sSQLReturn(,) As String
 		Dim odbcDB As MITAREXTransType
@@ -371,6 +371,11 @@ Cleanup:
 		odbcDB = Nothing
 		Erase sSQLReturn
 		Return bReturnVal
+
+ErrorHandler:
+		gcMisc.MMErrorMsg(Err, TypeName(Me), "GetContractException")
+		gsErrorMessage = gsErrorMessage & vbNewLine & Err.Description & ":  " & TypeName(Me) & ".GetContractException"
+		GoTo Cleanup
 
 	End Function
 
