@@ -226,7 +226,7 @@ Public Class MITAREXPatient : Implements _IPerson, _IGuarantor
 			ElseIf enumFormat And MITAREXBusinessEnums.NameFormatConstants.mmFirstMidInitLast Then
 
 				If Len(msMiddleName) > 0 Then
-					sTempName = Trim(msFirstName & Left(msMiddleName, 1) & ". " & msLastName)
+					sTempName = Trim(msFirstName & " " & Left(msMiddleName, 1) & ". " & msLastName)
 				Else
 					sTempName = Trim(msFirstName & " " & msLastName)
 				End If
