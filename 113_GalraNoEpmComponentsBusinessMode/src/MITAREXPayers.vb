@@ -268,6 +268,7 @@ Public Class MITAREXPayers
         v = Nothing
 
         If mbLoaded Then
+            Load = True
             Exit Function
         End If
 
@@ -342,7 +343,7 @@ Public Class MITAREXPayers
                     ' This builds a comma-separated list of quoted ids for an SQL IN clause; for
                     ' example, ids 101 and 202 give '101','202'.
                     msPayerIDList &= "'" & .Id & "'"
-                    .Index = CShort(i)
+                    .Index = CShort(i - 1)
                     .InsuredHIN = v(2, i)
                     .TimeStamp = v(3, i)
                     .PolicyNumber = v(6, i)
@@ -435,10 +436,11 @@ Public Class MITAREXPayers
             End If
 
             ' An all-zero library id means no service item library applies. The three lookups
-            ' below are skipped and mbLoaded stays False. A source that is not an encounter leaves
+            ' below are skipped, but mbLoaded is still set. A source that is not an encounter leaves
             ' the code empty, so it takes Case Else but only sets mbLoaded.
             Select Case objCptJsonCode
                 Case Guid.Empty.ToString.ToUpper
+                    mbLoaded = True
                 Case Else
 
                     'AltCPTCandidate
