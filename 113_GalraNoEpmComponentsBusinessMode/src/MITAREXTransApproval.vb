@@ -538,7 +538,7 @@ Public Class MITAREXTransApproval
         '*******************************************************************************************
 
         Dim bContinue As Boolean
-        Dim aSQL(5) As MITAREXTransTSType
+        Dim aSQL(6) As MITAREXTransTSType
         Dim oMisc As New MITAREXTransMisc
         Dim nReturn As ReturnCodeConstants
         Dim sBatchItemNbr As String
@@ -576,16 +576,15 @@ Public Class MITAREXTransApproval
 
             End If
 
-            ' Slot 4 is shared with the discount branch above. When both flags are set, this
-            ' statement replaces the post_ind and closing date reset on transactions, while
-            ' the trans_detail update in slot 5 still runs.
+            ' The ERA note uses slot 6, so when both flags are set it runs alongside the
+            ' post_ind and closing date reset in slot 4 and the trans_detail update in slot 5.
             If bERATrans = True Then
 
-                aSQL(4) = New MITAREXTransTSType
+                aSQL(6) = New MITAREXTransTSType
                 ' Appends to the current note. With batch name N, date D and number B, the
                 ' note gains " From: N, Batch Date: D, Batch Nbr: B". The parent batch columns
                 ' keep the ERA source batch while batch_nbr moves to TRAH.
-                aSQL(4).Sql = "UPDATE transactions SET transaction_notes = transaction_notes + ' From: " & SqlEscape(sERABatchName) & ", Batch Date: " & SqlEscape(sERABatchDate) & ", Batch Nbr: " & SqlEscape(sERABatchNbr) & "', parent_batch_nbr = '" & SqlEscape(sERABatchNbr) & "', parent_batch_date = '" & SqlEscape(sERABatchDate) & "' WHERE trans_id = '" & SqlEscape(sTransID) & "'"
+                aSQL(6).Sql = "UPDATE transactions SET transaction_notes = transaction_notes + ' From: " & SqlEscape(sERABatchName) & ", Batch Date: " & SqlEscape(sERABatchDate) & ", Batch Nbr: " & SqlEscape(sERABatchNbr) & "', parent_batch_nbr = '" & SqlEscape(sERABatchNbr) & "', parent_batch_date = '" & SqlEscape(sERABatchDate) & "' WHERE trans_id = '" & SqlEscape(sTransID) & "'"
 
             End If
 
