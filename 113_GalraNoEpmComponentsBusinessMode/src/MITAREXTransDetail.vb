@@ -695,9 +695,9 @@ ErrHandler:
 				If IsNumeric(mvDBAmount) Then LineItemBalance = LineItemBalance + CDec(mvDBAmount)
 			Else
 				' Dirty also rebuilds mcolCompareProperties from the current values. The
-				' checkpoint amount is subtracted as a magnitude, whatever its sign.
+				' checkpoint amount is subtracted with its stored sign.
 				If Me.Dirty("DBAmount") And IsNumeric(mcolProperties.Item("DBAmount").Value) Then
-					LineItemBalance = LineItemBalance - Abs(CDec(mcolProperties.Item("DBAmount").Value))
+					LineItemBalance = LineItemBalance - CDec(mcolProperties.Item("DBAmount").Value)
 					If IsNumeric(mvDBAmount) Then LineItemBalance = LineItemBalance + CDec(mvDBAmount)
 				End If
 			End If
