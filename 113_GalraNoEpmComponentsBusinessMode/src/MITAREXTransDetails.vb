@@ -184,8 +184,8 @@ LocalError:
                 If Count > 0 Then
                     If Not Current Is Nothing Then
                         If Current.Index > 1 Then
-                            Previous = mcolDetails.Item(Current.Index - 1)
-                            Current = mcolDetails.Item(Current.Index - 1)
+                            Previous = mcolDetails.Item(Current.Index - 2)
+                            Current = mcolDetails.Item(Current.Index - 2)
                         Else
                             Previous = Nothing
                         End If
@@ -211,9 +211,9 @@ LocalError:
             If Not mcolDetails Is Nothing Then
                 If Count > 0 Then
                     If Not Current Is Nothing Then
-                        If Current.Index < Count - CShort(1) Then
-                            Next_ = mcolDetails.Item(Current.Index + 1)
-                            Current = mcolDetails.Item(Current.Index + 1)
+                        If Current.Index < Count Then
+                            Next_ = mcolDetails.Item(Current.Index)
+                            Current = mcolDetails.Item(Current.Index)
                         Else
                             Next_ = Nothing
                         End If
@@ -234,8 +234,8 @@ LocalError:
         Get
             If Not mcolDetails Is Nothing Then
                 If Count > 0 Then
-                    Last = mcolDetails.Item(Count)
-                    Current = mcolDetails.Item(Count)
+                    Last = mcolDetails.Item(Count - 1)
+                    Current = mcolDetails.Item(Count - 1)
                 Else
                     Last = Nothing
                 End If
@@ -530,7 +530,7 @@ LocalError:
             ' position onward are then renumbered to stay consecutive.
             Current = Next_
             Select Case VarType(vValue)
-                Case VariantType.Short
+                Case VariantType.Short, VariantType.Integer
                     iIndex = Me.Item(CShort(vValue)).Index
                     mcolDetails.Item(CShort(vValue)).Destroy()
                     mcolDetails.Remove(CShort(vValue))
@@ -541,8 +541,8 @@ LocalError:
             End Select
             ' A zero index skips renumbering.
             If iIndex Then
-                For iLCV = iIndex To Count - 1
-                    Me.Item(iLCV).Index = iLCV
+                For iLCV = iIndex - 1 To Count - 1
+                    Me.Item(iLCV).Index = iLCV + 1
                 Next iLCV
             End If
         End If
