@@ -2022,6 +2022,8 @@ PROC_ERR:
 					.Vars(9) = sBatchDesc
 					If sBatchNbr = "AUCR" Then
 						.Vars(10) = "Auto Apply Unapp Enc CR"
+					ElseIf sBatchNbr = "TRAH" Then
+						.Vars(10) = "Trans Approval Hold Batch"
 					Else
 						.Vars(10) = IIf(sBatchNbr = "IFCO", "Patient Co-Payment", "Interface Unapplied Payment")
 					End If
