@@ -494,7 +494,7 @@ L1:
         With objTrans
             .Init()
             .Trans = "SELECT"
-            .Table = "transactions t left join user_mstr um1 on t.created_by = um1.user_id left join user_mstr um2 on t.created_by = um2.user_id "
+            .Table = "transactions t left join user_mstr um1 on t.created_by = um1.user_id left join user_mstr um2 on t.modified_by = um2.user_id "
             .Columns = "um1.first_name, um1.mi, um1.last_name, t.create_timestamp, um2.first_name, um2.mi, um2.last_name, t.modify_timestamp "
             .FormatCol(1) = TransTypeFormat.mmString
             .FormatCol(2) = TransTypeFormat.mmHyphen
