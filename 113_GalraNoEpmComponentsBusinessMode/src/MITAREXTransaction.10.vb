@@ -44,6 +44,11 @@ Partial Public Class MITAREXTransaction
 
         uRet = gcMisc.Process(gcODBC.DBLoadArray(objTrans, returnCollection, mmRec, intRetries, Nothing))
 
+        If returnCollection Is Nothing OrElse returnCollection.Length = 0 Then
+            objTrans = Nothing
+            Exit Sub
+        End If
+
         ' The first index is the column and the second is the row, both 1-based. (1,1) is the
         ' posted count and (2,1) is the deleted count. Any count above zero sets the flag.
         bBatchPosted = CBool(IIf(CDbl(returnCollection(1, 1)) > 0, True, False))
@@ -179,6 +184,7 @@ ClearSQLTS:
 ' the normal path. ReRaiseError then passes on any error that was recorded.
 ErrTrap:
         gcMisc.MMErrorMsg(Err, TypeName(Me), "ExecuteSQL")
+        gcODBC.mmTSEnableFlag = False
         GoTo ClearSQLTS
     End Function
 
