@@ -578,10 +578,12 @@ ErrorHandler:
             mobjDetails = Value
 ExitProperty:
             objDetail = Nothing
+            modPass.gcMisc.ReRaiseError()
             Exit Property
 ' A failure in Destroy jumps past the assignment. In that case the old collection stays in place
-' and no error reaches the caller.
+' and the error is passed on to the caller.
 ErrorHandler:
+            modPass.gcMisc.MMErrorMsg(Err, TypeName(Me), "Details")
             GoTo ExitProperty
         End Set
     End Property
@@ -951,7 +953,7 @@ ErrorHandler:
         Get
             ' The getter enforces the same 1000-character cap, so a value stored in the field
             ' without going through the setter is cut off on read.
-            If msClaimLvlRemarks.Length > 1000 Then
+            If msClaimLvlRemarks IsNot Nothing AndAlso msClaimLvlRemarks.Length > 1000 Then
                 msClaimLvlRemarks = msClaimLvlRemarks.Substring(0, 1000)
             End If
             Return msClaimLvlRemarks
