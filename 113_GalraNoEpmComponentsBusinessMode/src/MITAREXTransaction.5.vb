@@ -572,6 +572,7 @@ ErrorHandler:
 			' nothing was applied, the amount is blanked.
 			If mclValueAmout <> 0 Then
 				objSource.UnappliedAmount = CDec(objSource.UnappliedAmount)
+				UseCredit = True
 				If CBool(gcODBC.GetPracticePref(PreferenceKeyID.EpmPaymentPostAsPayment, False)) Then
 					DBAmount = mobjDetails.TotalPayments
 				Else
