@@ -283,7 +283,11 @@ SQLTS_Bye:
 SQLTS_Err:
         ' ** Return the largest available index.
         ' ** <0 if array is empty.
-        SQLTS = UBound(aobjTransTS)
+        If aobjTransTS Is Nothing Then
+            SQLTS = -1
+        Else
+            SQLTS = UBound(aobjTransTS)
+        End If
         GoTo SQLTS_Bye
 
     End Function
