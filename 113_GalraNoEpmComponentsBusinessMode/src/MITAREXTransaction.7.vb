@@ -39,6 +39,7 @@ Partial Public Class MITAREXTransaction
         Dim arSystemSQLTS() As MITAREXTransTSType
 
         Dim bProcessDetail As Boolean
+        Dim bSigEventLogged As Boolean
 
         sUpdateList = ""
         sColumnList = ""
@@ -47,6 +48,7 @@ Partial Public Class MITAREXTransaction
         Erase arSystemSQLTS
 
         If (Not Dirty("")) And (Not Details.Dirty) And (Not ClaimTransaction.Dirty("")) Then
+            Process = True
             GoTo ProcessSuccessful
         End If
 
@@ -321,8 +323,9 @@ Partial Public Class MITAREXTransaction
                         Next
                     End If
                     'for detail level considering only update
-                    If oDetail.NewDetail = False And geSource = GalraNo.Epm.Components.Misc.SourceApplication.mmSrcAppClaimMaintenance Then
+                    If oDetail.NewDetail = False And geSource = GalraNo.Epm.Components.Misc.SourceApplication.mmSrcAppClaimMaintenance And Not bSigEventLogged Then
                         LogSigEvents(Me, True)
+                        bSigEventLogged = True
                     End If
                 Next
 
@@ -331,7 +334,13 @@ Partial Public Class MITAREXTransaction
             End If
 
             If me.ReasonCodes.Dirty Then
-                ReDim Preserve mobjTransTS(UBound(mobjTransTS) + 1)
+                On Error Resume Next
+
+                lPreviousBound1 = UBound(mobjTransTS)
+
+                On Error GoTo ProcessCatch
+
+                ReDim Preserve mobjTransTS(lPreviousBound1 + 1)
                 mobjTransTS(UBound(mobjTransTS)) = New MITAREXTransTSType
 
                 mobjTransTS(UBound(mobjTransTS)).SQL = "delete from reason_code_links where trans_id = '" & Id & "' and practice_id = '" & PracticeID & "' and reason_code_type = '" & BizTranslateReasonCodeTypeDBValue(ReasonCodeTypeConstants.mmReasonCodeTypeTrans) & "'"
