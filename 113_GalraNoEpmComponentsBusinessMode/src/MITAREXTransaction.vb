@@ -333,10 +333,10 @@ Partial Public Class MITAREXTransaction
 
     Public Property DBDiscPercent() As String
         Get
-            If (mvDiscPercent Is Nothing) Then
+            If (msDBDiscPercent Is Nothing) Then
                 DBDiscPercent = Nothing
             Else
-                DBDiscPercent = mvDiscPercent
+                DBDiscPercent = msDBDiscPercent
             End If
         End Get
         Set(ByVal Value As String)
@@ -374,6 +374,7 @@ Partial Public Class MITAREXTransaction
                             Err.Raise(30098, TypeName(Me) & ".SpreadAmount") 'Invalid Property Value
                         Else
                             Call gcMisc.MMErrorMsg(Err, TypeName(Me), "SpreadAmount")
+                            mcSpreadAmount = Nothing
                         End If
                     Else
                         ' An accepted percentage is stored as a fraction. For example, 12.5
