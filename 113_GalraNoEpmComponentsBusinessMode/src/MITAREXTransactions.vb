@@ -77,7 +77,7 @@ Public Class MITAREXTransactions
 					If bSetCurrent Then
 						Current = Item(objTNum)
 					Else
-						First = Nothing
+						First = Item(objTNum)
 					End If
 				Else
                     First = Nothing
@@ -169,7 +169,7 @@ proc_error:
 					If bSetCurrent Then
 						Me.Current = Item(objTNum)
 					Else
-						Last = Nothing
+						Last = Item(objTNum)
 					End If
 				Else
                     Last = Nothing
@@ -261,7 +261,7 @@ proc_error:
 								If bSetCurrent Then
 									Me.Current = Item(objTNum)
 								Else
-									Next_ = Nothing
+									Next_ = Item(objTNum)
 								End If
 							Else
 								Next_ = Nothing
@@ -624,12 +624,12 @@ proc_error:
 		If Count > 0 Then
 			' The window is loaded around the row of CurrentBatchTransID, or around the first row
 			' when that ID is not found.
-			GetSingleTransObject(intIndex, objSource, bOptimized)
+			Dim sKey As String = GetSingleTransObject(intIndex, objSource, bOptimized)
 
 			RefreshIndexes()
 
 			If mcolTransactions.Count > 0 Then
-				Current = mcolTransactions.Item(0)
+				Current = Item(sKey)
 			End If
 		End If
 
@@ -654,6 +654,7 @@ proc_error:
         On Error GoTo proc_error
 
         Dim objFound As MITAREXTransaction = Nothing
+        Dim sTransID As String = String.Empty
 
         If mcolTransactions.Count > 0 Then
             ' Only Short and String keys are looked up; any other type removes nothing.
@@ -671,6 +672,7 @@ proc_error:
 
                     Dim iTemp As Int16
                     iTemp = .Index
+                    sTransID = .Id
 
                     mcolTransactions.Remove(.Id)
 
@@ -678,7 +680,7 @@ proc_error:
 
                 End With
 
-                RemoveFromMasterBatchList(vValue)
+                RemoveFromMasterBatchList(sTransID)
                 RefreshIndexes()
 
             End If
@@ -1105,7 +1107,7 @@ proc_error:
                     .OverrideProcessDate = mmEmptyDate
                 End If
 				.UpdateAADJProcessDate = False
-                .ReasonCodesDisplayOnly = asSQLData(33, 1)
+                .ReasonCodesDisplayOnly = asSQLData(31, 1)
                 .TimeStamp = asSQLData(22, 1)
                 .LinkID = Trim(asSQLData(18, 1))
 
@@ -1389,6 +1391,9 @@ proc_error:
 			' renumbered.
 			If mcolBatchTransactions.Item(iRow).TransID = vTransID Then
 				mcolBatchTransactions.Remove(iRow)
+				For iNext As Int16 = iRow To mcolBatchTransactions.Count
+					mcolBatchTransactions.Item(iNext).BatchIndex = iNext
+				Next
 				Exit For
 			End If
 		Next
