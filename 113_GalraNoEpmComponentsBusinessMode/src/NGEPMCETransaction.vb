@@ -1232,7 +1232,7 @@ Save_Error:
 			"Amount", "MerchantID", "RegKeyID", "Address", "ZipCode",
 			"UserID", "TrackData", "PaymentDesc", "SaleTaxAmount", "PONumber",
 			"TaxInd", "UserDef1", "UserDef2", "UserDef3", "UserDef4",
-			"Status", "SettledDate", "ETPostDate", " CVVCode", "Message",
+			"Status", "SettledDate", "ETPostDate", "CVVCode", "Message",
 			"AuthCode", "AVSCode", "Success", "ETProcessDate", "ETranType",
 			"CreditID"}
 		
@@ -1262,8 +1262,8 @@ Save_Error:
 			
 			vColFmt = New Object() {TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar,
 				TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar,
-				TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmCurrency,
 				TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar,
+				TransTypeFormat.mmCurrency, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar,
 				TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmCurrency, TransTypeFormat.mmChar,
 				TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar,
 				TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar, TransTypeFormat.mmChar,
@@ -1386,6 +1386,10 @@ SQLTS_Error:
 							Vendor = .Value
 						Case "BankAcctNbr"
 							BankAcctNbr = .Value
+						Case "RoutingNbr"
+							RoutingNbr = .Value
+						Case "BankAcctType"
+							BankAcctType = .Value
 						Case "CheckType"
 							CheckType = .Value
 						Case "Amount"

@@ -1458,7 +1458,7 @@ ErrorHandler:
                 iColumnFormat = New Object() {TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, _
                     TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, _
                     TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, _
-                    TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLCurrency, TransTypeFormat.mmSQLString, _
+                    TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLCurrency, _
                     TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, _
                     TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLCurrency, _
                     TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, TransTypeFormat.mmSQLString, _
@@ -1562,6 +1562,8 @@ ErrorHandler:
                     Case "PayMethod" : PayMethod = cProperty.Value
                     Case "Vendor" : Vendor = cProperty.Value
                     Case "BankAcctNbr" : BankAcctNbr = cProperty.Value
+                    Case "RoutingNbr" : RoutingNbr = cProperty.Value
+                    Case "BankAcctType" : BankAcctType = cProperty.Value
                     Case "CheckType" : CheckType = cProperty.Value
                     Case "Amount" : Amount = cProperty.Value
                     Case "MerchantID" : MerchantID = cProperty.Value
