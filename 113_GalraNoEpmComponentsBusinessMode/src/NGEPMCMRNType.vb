@@ -133,6 +133,11 @@ Public Class NGEPMCMRNType : Implements IDisposable
         ' will destroy it again.
         Destroy()
         mbDestroy = False
+        msMRNTypeID = vbNullString
+        msPracticeID = vbNullString
+        msDescription = vbNullString
+        msTimeStamp = vbNullString
+        menmRecordPhase = Nothing
 
     End Sub
 
