@@ -320,7 +320,7 @@ Public Class NGEPMEncounterChange
 	''' <summary>Determines whether the service month has changed.</summary>
 	Public Function CheckServiceDateMonth(ByVal OldServiceDate As Date, ByVal NewServiceDate As Date) As Boolean
 		CheckServiceDateMonth = False
-		If Month(OldServiceDate) <> Month(NewServiceDate) Then
+		If Month(OldServiceDate) <> Month(NewServiceDate) OrElse Year(OldServiceDate) <> Year(NewServiceDate) Then
 			CheckServiceDateMonth = True
 		End If
 	End Function
@@ -1369,7 +1369,7 @@ ERROR_:
         'put the encounter change back to charge.
         Dim NewServiceDate As String = sServiceDate
         Dim NewLocation As String = sLocation
-        Dim NewPrimPayId As String = msPrimPayerId
+        Dim NewPrimPayId As String = msPrimaryPayerID
         Dim NewPrimPersonPayerId As String = msPrimPersonPayerId
         Dim NewSecPersonPayerId As String = msSecPersonPayerId
         Dim NewSecPayerId As String = msSecPayerId
@@ -1391,7 +1391,7 @@ ERROR_:
             UpdateChargesWithOldChargeInfo(True, False)
         End If
 
-        UpdateEncounterChangeColumns(NewServiceDate, NewLocation, NewPrimPayId, NewPrimPersonPayerId, NewSecPersonPayerId, NewSecPayerId, msTerPersonPayerId, NewTerPayerId)
+        UpdateEncounterChangeColumns(NewServiceDate, NewLocation, NewPrimPayId, NewPrimPersonPayerId, NewSecPayerId, NewSecPersonPayerId, NewTerPayerId, NewTerPersonPayerId)
         UpdateChargesChangeColumns(NewServiceDate, NewLocation)
 
     End Function
@@ -2055,7 +2055,7 @@ ERROR_:
         If Me.msEncounterID IsNot String.Empty Then
 
             ChargeTransCount = UBound(TransTS)
-            lasti = ChargeTransCount
+            lasti = ChargeTransCount + 1
 
             iSeqNum = 1
             For j = 1 To arrChargeSeqNum.GetUpperBound(1)
