@@ -389,7 +389,7 @@ Public Class NGEPMPatResponsibility
                    mmPrimEstInsPayment = mmPrimLifetimeBenefitsRemaining
                ElseIf IsAnnualBenefitLimitApply = "Y" AndAlso ((mmTotalChargeAmt - mmPrimDeductible) * benefitPaidAtPerc >= mmPrimAnnualBenefitLimitRemaining) Then
                    mmPrimEstInsPayment = mmPrimAnnualBenefitLimitRemaining
-               ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmTotalChargeAmt - mmPrimDeductible) - ((mmTotalChargeAmt - mmPrimDeductible) * benefitPaidAtPerc) >= mmPrimOutOfPocketRemaining)) Then
+               ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmTotalChargeAmt - mmPrimDeductible) - ((mmTotalChargeAmt - mmPrimDeductible) * benefitPaidAtPerc) >= mmPrimOutOfPocketRemaining)) AndAlso benefitPaidAtPerc <> hundredPerc Then
                    mmPrimEstInsPayment = (mmPrimOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc)) - mmPrimOutOfPocketRemaining + ((mmTotalChargeAmt - (mmPrimOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc))) * percCoverageAfterOutofPocket)
                Else
                    mmPrimEstInsPayment = (mmTotalChargeAmt - mmPrimDeductible) * benefitPaidAtPerc
@@ -439,7 +439,7 @@ Public Class NGEPMPatResponsibility
                        mmPrimEstInsPayment = mmPrimLifetimeBenefitsRemaining
                    ElseIf IsAnnualBenefitLimitApply = "Y" AndAlso ((mmTotalChargeAmt - mmPrimDeductible) * benefitPaidAtPerc >= mmPrimAnnualBenefitLimitRemaining) Then
                        mmPrimEstInsPayment = mmPrimAnnualBenefitLimitRemaining
-                   ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmTotalChargeAmt - mmPrimDeductible) - ((mmTotalChargeAmt - mmPrimDeductible) * benefitPaidAtPerc) >= mmPrimOutOfPocketRemaining)) Then
+                   ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmTotalChargeAmt - mmPrimDeductible) - ((mmTotalChargeAmt - mmPrimDeductible) * benefitPaidAtPerc) >= mmPrimOutOfPocketRemaining)) AndAlso benefitPaidAtPerc <> hundredPerc Then
                        mmPrimEstInsPayment = (mmPrimOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc)) - mmPrimOutOfPocketRemaining + ((mmTotalChargeAmt - (mmPrimOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc))) * percCoverageAfterOutofPocket)
                    Else
                        mmPrimEstInsPayment = (mmTotalChargeAmt - mmPrimDeductible) * benefitPaidAtPerc
@@ -507,7 +507,7 @@ Public Class NGEPMPatResponsibility
                    mmSecEstInsPayment = mmSecLifetimeBenefitsRemaining
                ElseIf IsAnnualBenefitLimitApply = "Y" AndAlso ((mmPrimBalanceAmt - mmSecDeductible) * benefitPaidAtPerc >= mmSecAnnualBenefitLimitRemaining) Then
                    mmSecEstInsPayment = mmSecAnnualBenefitLimitRemaining
-               ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmPrimBalanceAmt - mmSecDeductible) - ((mmPrimBalanceAmt - mmSecDeductible) * benefitPaidAtPerc) >= mmSecOutOfPocketRemaining)) Then
+               ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmPrimBalanceAmt - mmSecDeductible) - ((mmPrimBalanceAmt - mmSecDeductible) * benefitPaidAtPerc) >= mmSecOutOfPocketRemaining)) AndAlso benefitPaidAtPerc <> hundredPerc Then
                    mmSecEstInsPayment = (mmSecOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc)) - mmSecOutOfPocketRemaining + ((mmPrimBalanceAmt - (mmSecOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc))) * percCoverageAfterOutofPocket)
                Else
                    mmSecEstInsPayment = (mmPrimBalanceAmt - mmSecDeductible) * benefitPaidAtPerc
@@ -557,7 +557,7 @@ Public Class NGEPMPatResponsibility
                        mmSecEstInsPayment = mmSecLifetimeBenefitsRemaining
                    ElseIf IsAnnualBenefitLimitApply = "Y" AndAlso ((mmPrimBalanceAmt - mmSecDeductible) * benefitPaidAtPerc >= mmSecAnnualBenefitLimitRemaining) Then
                        mmSecEstInsPayment = mmSecAnnualBenefitLimitRemaining
-                   ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmPrimBalanceAmt - mmSecDeductible) - ((mmPrimBalanceAmt - mmSecDeductible) * benefitPaidAtPerc) >= mmSecOutOfPocketRemaining)) Then
+                   ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmPrimBalanceAmt - mmSecDeductible) - ((mmPrimBalanceAmt - mmSecDeductible) * benefitPaidAtPerc) >= mmSecOutOfPocketRemaining)) AndAlso benefitPaidAtPerc <> hundredPerc Then
                        mmSecEstInsPayment = (mmSecOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc)) - mmSecOutOfPocketRemaining + ((mmPrimBalanceAmt - (mmSecOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc))) * percCoverageAfterOutofPocket)
                    Else
                        mmSecEstInsPayment = (mmPrimBalanceAmt - mmSecDeductible) * benefitPaidAtPerc
@@ -622,7 +622,7 @@ Public Class NGEPMPatResponsibility
                    mmTertEstInsPayment = mmTertLifetimeBenefitsRemaining
                ElseIf IsAnnualBenefitLimitApply = "Y" AndAlso ((mmSecBalanceAmt - mmTertDeductible) * benefitPaidAtPerc >= mmTertAnnualBenefitLimitRemaining) Then
                    mmTertEstInsPayment = mmTertAnnualBenefitLimitRemaining
-               ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmSecBalanceAmt - mmTertDeductible) - ((mmSecBalanceAmt - mmTertDeductible) * benefitPaidAtPerc) >= mmTertOutOfPocketRemaining)) Then
+               ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmSecBalanceAmt - mmTertDeductible) - ((mmSecBalanceAmt - mmTertDeductible) * benefitPaidAtPerc) >= mmTertOutOfPocketRemaining)) AndAlso benefitPaidAtPerc <> hundredPerc Then
                    mmTertEstInsPayment = (mmTertOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc)) - mmTertOutOfPocketRemaining + ((mmSecBalanceAmt - (mmTertOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc))) * percCoverageAfterOutofPocket)
                Else
                    mmTertEstInsPayment = (mmSecBalanceAmt - mmTertDeductible) * benefitPaidAtPerc
@@ -669,7 +669,7 @@ Public Class NGEPMPatResponsibility
                        mmTertEstInsPayment = mmTertLifetimeBenefitsRemaining
                    ElseIf IsAnnualBenefitLimitApply = "Y" AndAlso ((mmSecBalanceAmt - mmTertDeductible) * benefitPaidAtPerc >= mmTertAnnualBenefitLimitRemaining) Then
                        mmTertEstInsPayment = mmTertAnnualBenefitLimitRemaining
-                   ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmSecBalanceAmt - mmTertDeductible) - ((mmSecBalanceAmt - mmTertDeductible) * benefitPaidAtPerc) >= mmTertOutOfPocketRemaining)) Then
+                   ElseIf IsAnnualOutOfPocketMaxApply = "Y" AndAlso (((mmSecBalanceAmt - mmTertDeductible) - ((mmSecBalanceAmt - mmTertDeductible) * benefitPaidAtPerc) >= mmTertOutOfPocketRemaining)) AndAlso benefitPaidAtPerc <> hundredPerc Then
                        mmTertEstInsPayment = (mmTertOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc)) - mmTertOutOfPocketRemaining + ((mmSecBalanceAmt - (mmTertOutOfPocketRemaining / (hundredPerc - benefitPaidAtPerc))) * percCoverageAfterOutofPocket)
                    Else
                        mmTertEstInsPayment = (mmSecBalanceAmt - mmTertDeductible) * benefitPaidAtPerc
@@ -706,5 +706,6 @@ Public Class NGEPMPatResponsibility
                Case InsuranceType.Tertiary
                    mmTertBalanceAmt = mmPatResponsibilityAmt
            End Select
+           CalcPatResponsibility = True
 	End Function
 End Class
