@@ -196,16 +196,16 @@ ErrorHandler:
         Select Case miFormatType
             Case 4 ' Account/visit message
 
-                If sKeyAscii = "A" Then cmdAction_Click(Me.cmdAction(0), New System.EventArgs())
-                If sKeyAscii = "E" Then cmdAction_Click(Me.cmdAction(1), New System.EventArgs())
-                If sKeyAscii = "C" Then cmdAction_Click(Me.cmdAction(2), New System.EventArgs())
+                If sKeyAscii = "A" Then cmdAction_Click(Me.cmdAction(1), New System.EventArgs())
+                If sKeyAscii = "E" Then cmdAction_Click(Me.cmdAction(0), New System.EventArgs())
+                If sKeyAscii = "C" And Not ForceUnapp Then cmdAction_Click(Me.cmdAction(3), New System.EventArgs())
 
             Case 3 ' account/visit message
 
 
-                If sKeyAscii = "A" Then cmdAction_Click(Me.cmdAction(0), New System.EventArgs())
-                If sKeyAscii = "I" Then cmdAction_Click(Me.cmdAction(1), New System.EventArgs())
-                If sKeyAscii = "C" Then cmdAction_Click(Me.cmdAction(2), New System.EventArgs())
+                If sKeyAscii = "A" Then cmdAction_Click(Me.cmdAction(1), New System.EventArgs())
+                If sKeyAscii = "I" Then cmdAction_Click(Me.cmdAction(0), New System.EventArgs())
+                If sKeyAscii = "C" And Not ForceUnapp Then cmdAction_Click(Me.cmdAction(3), New System.EventArgs())
 
 
         End Select
