@@ -108,7 +108,7 @@ Partial Module modBusinessModel
                         Else
                             gcMisc.ShowMessageBox(sMessage, MsgBoxStyle.Critical)
                         End If
-                        GoTo BadError
+                        GoTo BadSub
                 End Select
 
                 'Just in case someone tries it from the default ivars
@@ -117,16 +117,16 @@ Partial Module modBusinessModel
                 iTransactionSpreadMethod = objTransaction.SpreadMethod
             End If
 
-            'SNIP-1013 - set transaction's dbamount to zero before re-spread starts
-            If objTransaction.SpreadMethod = TransactionSpreadMethodConstants.mmTransSpreadMethodPctOfCharge Then
-                objTransaction.DBAmount = 0
-            End If
-
             ' A non-numeric DBAmount leaves dSpreadAmount at 0. Math.Abs makes every spread work
             ' on a positive amount, and lSignedNumFactor applies the sign per detail.
             If IsNumeric(objTransaction.DBAmount) Then
                 'dbamount is always what is going to be spread
                 dSpreadAmount = Math.Abs(CDec(objTransaction.DBAmount))
+            End If
+
+            'SNIP-1013 - set transaction's dbamount to zero before re-spread starts
+            If objTransaction.SpreadMethod = TransactionSpreadMethodConstants.mmTransSpreadMethodPctOfCharge Then
+                objTransaction.DBAmount = 0
             End If
 
             'Check to see if we have a negative transaction
@@ -856,7 +856,7 @@ SkipToNextDefTran5:
                     If dSpreadAmount >= 0 And dSpreadAmount <> dTransactionAmount And bChargeAmountChanged Then
                         If sSpreadBy <> Nothing Then
                             objTransaction.Details(sSpreadBy).Amount = _
-                                objTransaction.Details(sSpreadBy).Amount + (CDec(dSpreadAmount) - CDec(dTransactionAmount))
+                                objTransaction.Details(sSpreadBy).Amount + ((CDec(dSpreadAmount) - CDec(dTransactionAmount)) * lSignedNumFactor)
                         End If
                     End If
 
