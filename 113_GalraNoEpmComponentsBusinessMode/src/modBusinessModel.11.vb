@@ -288,6 +288,7 @@ ErrLabel:
                 sForm = objDetail.ParentCharge.SIMForm
             ElseIf sForm = "PATIENT" Then
                 SettleToPayer = False
+                Exit Function
             End If
 
             ' A dental form settles only to a dental payer, and any other form only to a
@@ -401,7 +402,7 @@ ErrLabel:
         If bPayerActiveInd Then
             If Len(sPayerExpirationDate) = 0 Then
                 PayerActiveEffective = True
-            ElseIf sEncounterDate < sPayerExpirationDate Then
+            ElseIf sEncounterDate <= sPayerExpirationDate Then
                 PayerActiveEffective = True
             End If
         End If
@@ -426,7 +427,11 @@ ErrLabel:
                      "' and source_type = '" & Replace(sTransSourceType, "'", "''") & "' and payer_id = '" & Replace(sTransPayerID, "'", "''") & "'"
 
             ' Without this filter any transaction for the same payer and source matches.
-            If bAltPayer Then .Where = .Where & " and alt_payer_ind = 'Y'"
+            If bAltPayer Then
+                .Where = .Where & " and alt_payer_ind = 'Y'"
+            Else
+                .Where = .Where & " and (alt_payer_ind is null or alt_payer_ind <> 'Y')"
+            End If
         End With
 
         gcMisc.Process(gcODBC.DBLoadArray(tTrans, tRet, iRet, iCnt))
