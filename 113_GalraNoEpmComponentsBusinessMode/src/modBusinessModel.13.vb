@@ -54,9 +54,9 @@ Partial Module modBusinessModel
             cSIMInfo.ServiceItemID = Trim(asarray(1, 1))
             cSIMInfo.ServiceItemDesc = Trim(asarray(2, 1))
             cSIMInfo.PlaceOfService = Trim(asarray(3, 1))
-            cSIMInfo.PlaceOfServiceDesc = Trim(asarray(4, 1))
+            cSIMInfo.PlaceOfServiceDesc = Trim(asarray(6, 1))
             cSIMInfo.TypeOfService = Trim(asarray(5, 1))
-            cSIMInfo.CPT4CodeDesc = Trim(asarray(6, 1))
+            cSIMInfo.CPT4CodeDesc = Trim(asarray(4, 1))
             cSIMInfo.Narrative = Trim(asarray(7, 1))
             cSIMInfo.CPT4Code = Trim(asarray(8, 1))
 
@@ -180,7 +180,8 @@ Partial Module modBusinessModel
             ElseIf Trim(asArray(1, 1)) <> "" Then
                 ' This is a text comparison against the stored dates. A date on either
                 ' boundary counts as outside the window.
-                If sDOS <= Trim(asArray(2, 1)) Or sDOS >= Trim(asArray(3, 1)) Then
+                Dim sCompareDOS As String = If(String.IsNullOrEmpty(sDOS), Format(dateOnService, "yyyyMMdd"), sDOS)
+                If sCompareDOS <= Trim(asArray(2, 1)) Or sCompareDOS >= Trim(asArray(3, 1)) Then
                     BizGetCurrentPayerFormDefault = "PATIENT"
                 Else
                     BizGetCurrentPayerFormDefault = Trim(asArray(1, 1))
