@@ -28,6 +28,7 @@ Partial Module modBusinessModel
 
         Dim o_MITAREXTransType = New MITAREXTransType
         sResults = Nothing
+        sBatchesSQL = Nothing
 
         ' Used as batch date, posted date and group date. This makes the existence check below a
         ' once-per-day rule for each practice and batch number.
