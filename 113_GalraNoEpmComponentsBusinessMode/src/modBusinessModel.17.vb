@@ -79,12 +79,15 @@ Partial Module modBusinessModel
                 enuMITAREXTrans = New MITAREXTransaction
                 ' sTransID must match a transaction in the collection. Exit For leaves
                 ' enuDBTransactionList on the match, and the code below reads it as the original.
+                Dim bTransFound As Boolean = False
                 For Each enuDBTransactionList In colMITAREXTransactions
                     If enuDBTransactionList.Id = sTransID Then
                         colMITAREXTransactions.Copy(enuDBTransactionList, enuMITAREXTrans, False)
+                        bTransFound = True
                         Exit For
                     End If
                 Next
+                If Not bTransFound Then Exit Function
                 With enuMITAREXTrans
                     .SetCheckPoint(Nothing, "", False)
                     .NewTransaction = True
