@@ -35,6 +35,7 @@ Partial Module modBusinessModel
         Dim lTZOffset As Integer = 0
         Dim sLastExtRecID As String = Nothing
         Dim sSQL As String
+        Dim bArchiveQueued As Boolean = False
 
         Try
             ' With no DSN the static time-zone check is used. Otherwise a helper is built from the
@@ -149,6 +150,7 @@ Partial Module modBusinessModel
                 sSQL = sSQL & sRejectedIDs & ")"
                 asSQL(i).Sql = sSQL
             End If
+            bArchiveQueued = True
 
             For j = 0 To objEncounter.ExtCharges.Count - 1
                 ' Only consecutive repeats of the same ExtRecID are skipped. The same ID appearing
@@ -178,11 +180,11 @@ Partial Module modBusinessModel
         Catch ex As Exception
             gcMisc.WriteToDebugLogFile("ExtArchive Error = '" & ex.Message.ToString() & "'")
         Finally
-            ' This runs in Finally, so the holding-tank delete and the batch in asSQL execute even
-            ' when the Try block failed. In that case the batch holds only the statements queued
-            ' before the failure.
+            ' This runs in Finally, so the batch in asSQL executes even when the Try block failed;
+            ' the holding-tank delete is added only once the archive inserts were queued. In that
+            ' case the batch holds only the statements queued before the failure.
             Try
-                If Trim(sAllIDs) <> vbNullString Then
+                If Trim(sAllIDs) <> vbNullString AndAlso bArchiveQueued Then
                     ' Keep this delete after the archive inserts in asSQL, because those inserts
                     ' select their rows from ext_charge_holding_tank.
                     With cTemp
@@ -543,6 +545,9 @@ CleanUp:
 
 ErrHandler:
         Call gcMisc.MMErrorMsg(Err, "modBusinessModel", "LogCreditDateSigEvent")
+        If Not cLayer Is Nothing Then
+            gcSigEvents.MMLayers.Remove(cLayer.Index)
+        End If
         GoTo CleanUp
     End Sub
 
