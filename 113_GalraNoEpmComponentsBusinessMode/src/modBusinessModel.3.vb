@@ -61,6 +61,7 @@ Partial Module modBusinessModel
             With gcSigEvents.MMLayers
                 .Remove(esl.Index)
             End With
+            esl = Nothing
         End If
 ProcExit:
         e = Nothing
@@ -70,6 +71,7 @@ ProcExit:
 
 ProcError:
         gcMisc.MMErrorMsg(Err, "modBusinessModel", "LogCreditDateSigEvent")
+        If Not esl Is Nothing Then gcSigEvents.MMLayers.Remove(esl.Index)
         GoTo ProcExit
     End Sub
 
