@@ -68,6 +68,7 @@ Partial Module modBusinessModel
         With cLayer
             cSigLayers.Remove(.Index)
         End With
+        cLayer = Nothing
 PROC_EXIT:
         cCur = Nothing
         cEvent = Nothing
@@ -80,6 +81,7 @@ PROC_EXIT:
 PROC_ERR:
         gcMisc.MMErrorMsg(Err, "modBusinessModel", "LogSigEvents")
         gsErrorMessage &= vbNewLine & Err.Description & ":  modBusinessModel.MMLogSigEvents"
+        If Not cLayer Is Nothing Then gcSigEvents.MMLayers.Remove(cLayer.Index)
         Resume PROC_EXIT
     End Sub
 
@@ -336,7 +338,9 @@ PROC_ERR:
         ' Posted takes precedence over deleted, so a posted batch gives 2 even when delete_ind is
         ' "Y". A deleted batch that is not posted gives 1, and any other batch gives 0. Column 1
         ' is posted_date and column 2 is delete_ind, matching the order of .Columns.
-        If sSQLData(1, 1) <> vbNullString Then
+        If lNbrReads < 1 Then
+            BatchStatus = 0
+        ElseIf sSQLData(1, 1) <> vbNullString Then
             BatchStatus = 2
         ElseIf sSQLData(2, 1) = "Y" Then
             BatchStatus = 1
