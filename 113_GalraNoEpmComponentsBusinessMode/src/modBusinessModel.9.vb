@@ -198,6 +198,7 @@ CleanUp:
         Dim sChargeBatchPracID As String = String.Empty
 
         Dim vUnappliedAmount As Object
+        Dim bRestoreActiveBatch As Boolean = False
 
         ' - Standard Error Handling
         On Error GoTo ERROR_HANDLER
@@ -238,6 +239,7 @@ CleanUp:
                         gsActiveBatchDate = Nothing
                         gsActiveBatchNbr = Nothing
                         gsActiveBatchPracID = Nothing
+                        bRestoreActiveBatch = True
 
                         objMisc.BatchInfo = Nothing
 
@@ -425,6 +427,11 @@ CleanUp:
         '- End Unapplied
 
 CleanUp:
+        If bRestoreActiveBatch And sActiveBatchNbr <> mmTransAutoUnappCreditBatchNbr Then
+            gsActiveBatchNbr = sActiveBatchNbr
+            gsActiveBatchDate = sActiveBatchDate
+            gsActiveBatchPracID = sActiveBatchPracID
+        End If
         'UPGRADE_NOTE: Object b may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
         b = Nothing
         objChargeDetail = Nothing
