@@ -470,13 +470,17 @@ Partial Friend Module modBusinessModel
                         lErrPtr = gcMisc.Process(gcODBC.DBLoadArray(loTrans, sList, iFetchRows, lValidSimNumRows, Nothing))
                         ' Outside encounter mode the rate matches when it lists no items at
                         ' all, or when sSIM is listed with an exclude indicator other than
-                        ' "Y". A listed item marked "Y" stops the search without a match, and
-                        ' an item missing from a non-empty list does not match either.
+                        ' "Y". With "Y" the list excludes: an item missing from the list
+                        ' matches and a listed item does not.
                         bRecFnd = False
                         If lValidSimNumRows > 0 Then
+                            If sList(2, 1) = "Y" Then
+                                bRecFnd = True
+                            End If
                             For cnt = 1 To lValidSimNumRows Step 1
                                 If sSIM = sList(1, cnt) Then
                                     If sList(2, cnt) = "Y" Then
+                                        bRecFnd = False
                                         Exit For
                                     Else
                                         bRecFnd = True
