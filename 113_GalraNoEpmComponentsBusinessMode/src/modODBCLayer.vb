@@ -78,7 +78,7 @@ Friend Module modODBCLayer
                 gsINIFileName = ngINIFileName
             Else
                 ' if we can't find it, we still can't show a debug message
-                gcMisc.ShowMessageBox(String.Concat("Unable to locate ", sWindowsDir, "."), MsgBoxStyle.Critical, "GalraNo")
+                gcMisc.ShowMessageBox(String.Concat("Unable to locate the Windows directory for ", ngINIFileName, "."), MsgBoxStyle.Critical, "GalraNo")
                 ' Leaves before gcODBC is touched, so the function returns False.
                 Exit Function
             End If
@@ -163,6 +163,7 @@ Friend Module modODBCLayer
 
 L0:
         ' No Exit Function follows, so execution continues into L1.
+        bOk = False
         ExitApp()
 L1:
         InitODBC = bOk
