@@ -235,6 +235,7 @@ Public Class MITAREXSessionAlerts
 
         ' Source types not listed above leave sID empty. Collection items are 1-based. CShort
         ' caps the scan at 32767 entries, and the conversion overflows beyond that.
+        If String.IsNullOrEmpty(sID) Then Return False
         With mcViewedSources
             For i = 1 To CShort(.Count)
                 If .Item(i) = sID Then Return bViewed
@@ -1002,17 +1003,17 @@ Public Class MITAREXSessionAlerts
                     msWorkPersonID = sSourceID
                 End If
 
+                If mcODBC.GetPracticePref(PreferenceKeyID.mmShowTaskAlertsChart) Then
+                    msWorkPersonID = sSourceID
+                End If
+
                 'Only check to show work account alerts from chart...
                 'Determine to see account alerts from a chart
                 If mcODBC.GetPracticePref(PreferenceKeyID.mmShowAlertsAccountFromChart) Then
                     ' AccountIDFromPersonID compares the guarantor with msWorkPersonID to
                     ' choose the name "Self", so msWorkPersonID must be assigned before this
-                    ' call. When mmShowAlertsChart is off, it is still empty at this point.
+                    ' call. When neither chart preference above is on, it is still empty at this point.
                     msWorkAccountID = AccountIDFromPersonID(sSourceID, msWorkAccountName)
-                End If
-
-                If mcODBC.GetPracticePref(PreferenceKeyID.mmShowTaskAlertsChart) Then
-                    msWorkPersonID = sSourceID
                 End If
 
             Case SessionAlertsSourceType.mmSourceAppointment
@@ -1341,10 +1342,10 @@ ShowAlertsError:
                 End If
 
                 ' The text after the first ": " becomes ApptDateTime. Example: "Chart
-                ' accessed: X" gives "X". With no ": ", InStr returns 0 and the text from the
-                ' second character on is used.
+                ' accessed: X" gives "X". With no ": ", InStr returns 0 and ApptDateTime
+                ' stays Nothing.
                 iSpace = InStr(sMessage, ": ", CompareMethod.Text)
-                sMyDateTime = Mid(sMessage, iSpace + 2)
+                If iSpace > 0 Then sMyDateTime = Mid(sMessage, iSpace + 2)
 
         End Select
         ' ApptDateTime is set only for chart events. Other events leave it Nothing.
