@@ -175,6 +175,7 @@ L1:     gcMisc.MMErrorMsg(Err(), TypeName(Me), "GoExit") : Resume L0
         iRC = gcMisc.Process(gcODBC.DBSetMaxLengths(moTrans, mcTrans, Nothing))
 
         'Set the type dropdown
+        Dim iProvType As Integer = cboProvType.SelectedIndex
         cboProvType.Items.Clear()
         ' Each item's position is the index that Go and Search use by number. The *_ind names are
         ' the column names Search puts in its WHERE clause.
@@ -192,6 +193,7 @@ L1:     gcMisc.MMErrorMsg(Err(), TypeName(Me), "GoExit") : Resume L0
             cboProvType.Items.Add(8, Nothing, "MD Anesthesia", Nothing, Nothing, 0, False, True, "provider_type_medical_director_ind", Nothing)
             cboProvType.Items.Add(9, Nothing, "Anesthesia Provider", Nothing, Nothing, 0, False, True, "provider_type_anesthesia_provider_ind", Nothing)
         End If
+        If iProvType > 0 Then cboProvType.SelectedIndex = iProvType
 
 L0:     Me.ResumeLayout()
         Exit Sub
@@ -242,6 +244,8 @@ L1:     gcMisc.MMErrorMsg(Err(), TypeName(Me), "SetupResultGridExit") : Resume L
 
     End Sub
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub SetupFormImages()
 
         'Turn lookup on
@@ -252,7 +256,9 @@ L1:     gcMisc.MMErrorMsg(Err(), TypeName(Me), "SetupResultGridExit") : Resume L
         MITAREXImages.SetupImage(pSortDesc, "LISTSORTDESC")
 
         'Set the form icon
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgLookup.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgLookup.Image, Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
     End Sub
 
@@ -454,7 +460,7 @@ L0:     gcMisc.MMErrorMsg(Err(), TypeName(Me), "IsValidNPI")
                     Exit Sub
                 Else
                     If txtNPI.Text <> Nothing Then
-                        .Where = .Where & " and pm.national_provider_id = '" & txtNPI.Text & "'"
+                        .Where = .Where & " and pm.national_provider_id = '" & Replace(Replace(txtNPI.Text, " ", ""), "-", "") & "'"
                     End If
                 End If
 
@@ -647,21 +653,21 @@ L1:     gcMisc.MMErrorMsg(Err(), TypeName(Me), "SelectProviderExit") : Resume L0
         'From the click event...only sort the header
         If Index = -1 And AreaType = 6 And Button = 1 Then
             With lstResults
-                ' Image.Equals compares references, so this matches only when the column holds the
+                ' The Is test compares references, so this matches only when the column holds the
                 ' very pSortAsc or pSortDesc object. Any other picture takes the Else branch and
                 ' starts ascending.
-                If .ColumnPicture(ColNum).Equals(pSortDesc) Then
+                If .ColumnPicture(ColNum) Is pSortDesc Then
                     .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.ngLBAscending, False, "")
-                    lstResults.ColumnPictureAlign(ngColLastName) = 1
+                    lstResults.ColumnPictureAlign(ColNum) = 1
                     .ColumnPicture(ColNum) = pSortAsc
-                ElseIf .ColumnPicture(ColNum).Equals(pSortAsc) Then
+                ElseIf .ColumnPicture(ColNum) Is pSortAsc Then
                     .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.ngLBDescending, False, "")
-                    lstResults.ColumnPictureAlign(ngColLastName) = 1
+                    lstResults.ColumnPictureAlign(ColNum) = 1
                     .ColumnPicture(ColNum) = pSortDesc
                 Else
                     ClearResultGridSortImages()
                     .SortDependents(-1, ColNum, GalraNo.Epm.Components.ListBox.ListBoxSort.ngLBAscending, False, "")
-                    lstResults.ColumnPictureAlign(ngColLastName) = 1
+                    lstResults.ColumnPictureAlign(ColNum) = 1
                     .ColumnPicture(ColNum) = pSortAsc
                 End If
 
