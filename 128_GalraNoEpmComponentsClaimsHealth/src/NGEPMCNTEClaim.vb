@@ -1,7 +1,7 @@
 Imports GalraNo.Epm.Components.Claims.HealthCareClaim
 Imports GalraNo.Epm.Components.Claims.SegmentParent
 ''' <summary>
-''' Claim-level note. It accepts the widest set of reference codes, but only some of them can be
+''' Claim-level note. It accepts the widest set of reference codes, and each of them can be
 ''' read back as text.
 ''' </summary>
 Public Class NGEPMCNTEClaim
@@ -50,9 +50,9 @@ Public Class NGEPMCNTEClaim
     End Property
     Private Property _NGEPMINTESegment_NTE01 As String Implements _NGEPMINTESegment.NTE01
         Get
-            ' Only AddtlInfo through ThirdParty (1 to 6) have text here. Codes 7 to 18 reach Case
-            ' Else and read as an empty string. For example, assigning "ALG" stores Allergies (7),
-            ' and reading NTE01 afterwards gives "", not "ALG". None gives Nothing, which keeps
+            ' Every code from 1 to 18 has text here. Any other value reaches Case Else and reads
+            ' as an empty string. For example, assigning "ALG" stores Allergies (7), and reading
+            ' NTE01 afterwards gives "ALG". None gives Nothing, which keeps
             ' "not set" apart from "set but without text".
             Select Case NoteReferenceCode
                 Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1AddtlInfo
@@ -67,6 +67,30 @@ Public Class NGEPMCNTEClaim
                     Return "PMT"
                 Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1ThirdParty
                     Return "TPO"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1Allergies
+                    Return "ALG"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1DME
+                    Return "DME"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1Medications
+                    Return "MED"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1Nutritional
+                    Return "NTR"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1Orders
+                    Return "ODT"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1FunctionalLimits
+                    Return "RHB"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1ReasonsPatient
+                    Return "RLH"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1TimesAndReasons
+                    Return "RNH"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1UnusualHome
+                    Return "SET"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1Safety
+                    Return "SFM"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1Supplementary
+                    Return "SPT"
+                Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1UpdatedInfo
+                    Return "UPI"
                 Case NGEPMCNTESegments.NTENoteReferenceCodeConstants1.mmNTENoteReferenceCode1None
                     Return Nothing
                 Case Else
