@@ -228,7 +228,7 @@ Partial Public Module modReportListings
         If bEMRReport = True Then
             If MMUseReportServer(10, "User Image Description Master") Then Exit Sub
         Else
-            If MMUseReportServer(10, "User Note Descriptions") Then Exit Sub
+            If MMUseReportServer(10, "User Note Description Master") Then Exit Sub
         End If
 
         If bEMRReport = True Then
