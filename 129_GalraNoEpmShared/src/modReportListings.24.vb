@@ -375,9 +375,9 @@ CatchAllError:
                 .ReportOrigName = "Location"
                 .ReportType = eMMSReportTypes.eMMFileMaint
 
-                ' Assigned after the Location drill type above, so this is the value RPropt holds
+                ' Repeats the Location drill type above, so this is the value RPropt holds
                 ' when the designer receives it.
-                .DrillType = eDrillType.RevenueCodeCrossReference_Location
+                .DrillType = eDrillType.Location
             End With
 
 
