@@ -233,7 +233,7 @@ Cleanup:
 
         InitPass(oRpts)
         With oRpts
-            .MMRptDMEMstrPayer()
+            .MMRptDMEMstrPayerPractice()
             .ReportColumns(ReportColumns)
             oRptTrans = .TransType
         End With
