@@ -561,6 +561,7 @@ Partial Public Module modReportListings
             .ReportSQL(strTransSQL)
             .ReportFilterSQLType(bytFilterSQLType)
             .ReportColumns(strReportColumns)
+            .ReportFilterFields(strReportFilterFields)
             ' Header 6 comes from the same practice preference as in the other listings.
             .SetReportHeader(6, CType(gcODBC.GetPracticePref(PreferenceKeyID.pkid1984, False), String), 1, Nothing)
             .SetReportHeader(1, "Master File", 1, Nothing)
