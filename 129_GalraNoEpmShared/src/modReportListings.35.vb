@@ -408,9 +408,9 @@ Partial Public Module modReportListings
 
         FilterSQLType = Nothing
 
-		' The report server is checked under the name "Anesthesia Concurrency Audit Libraries",
-		' while the local start and report name use the payer-detail title.
-		If MMUseReportServer(ReportClass.Reports, "Anesthesia Concurrency Audit Libraries") Then Exit Sub
+		' The report server is checked under the payer-detail title,
+		' the same name used by the local start and report name.
+		If MMUseReportServer(ReportClass.Reports, "Anesthesia Concurrency Audit Library With Payer Detail") Then Exit Sub
         If Not MMStartReport("Anesthesia Concurrency Audit Library With Payer Detail") Then Exit Sub
 
         InitPass(rpt)
