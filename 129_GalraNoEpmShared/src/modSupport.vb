@@ -140,7 +140,11 @@ Module modSupport
         If TypeOf Pic Is System.Drawing.Bitmap Then
             ' Only Bitmap images become the form icon. Any other image leaves the icon as it
             ' was.
-            frm.Icon = System.Drawing.Icon.FromHandle(CType(Pic, Bitmap).GetHicon)
+            Dim hIcon As IntPtr = CType(Pic, Bitmap).GetHicon
+            Using oTmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                frm.Icon = CType(oTmpIcon.Clone(), System.Drawing.Icon)
+            End Using
+            DestroyIcon(hIcon)
         End If
     End Sub
 
@@ -229,8 +233,8 @@ Module modSupport
                     iTileHeight = objPic.Height
                     ' Tile counts are whole numbers from integer division of thousandths. For
                     ' example, 25400 \ 5000 gives 5.
-                    iNumTiles = SingleToHimetric(.ScaleWidth) \ iTileWidth
-                    jNumTiles = SingleToHimetric(.ScaleHeight) \ iTileHeight
+                    iNumTiles = CShort(CInt((.ScaleWidth) * 1000) \ iTileWidth)
+                    jNumTiles = CShort(CInt((.ScaleHeight) * 1000) \ iTileHeight)
 
                     ' Both loops include their upper bound, so one extra column and row covers
                     ' the part left over. Five whole tiles means six are drawn.
@@ -391,12 +395,12 @@ Module modSupport
 
             Case "UNSET"
 
-                System.Windows.Forms.Cursor.Current = miLastMousePointer(iIndex)
-
-                If iIndex < LBound(miLastMousePointer) Then
+                If iIndex <= LBound(miLastMousePointer) Then
                     gcMisc.ShowMessageBox("This Procedure or Form_Load has called unmatched MousePointer UNSET procedures.  Please note the screen you are loading or working with.", MsgBoxStyle.ApplicationModal + MsgBoxStyle.Exclamation, "")
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                 Else
+                    System.Windows.Forms.Cursor.Current = miLastMousePointer(iIndex)
+
                     ' Each UNSET shrinks the array by one, so its upper bound always tracks
                     ' how many SET calls are still open. SET and UNSET calls must be paired.
                     ReDim Preserve miLastMousePointer(iIndex - 1)
@@ -456,7 +460,7 @@ Module modSupport
                     If (PixelsToTwipsX(.Width) <> 3600) Then
                         .Width = (TwipsToPixelsX(3600))
                     End If
-                    .Left = (((CObj(Application.OpenForms.Item(0)).pnlIcons.Left - 3600) - 15))
+                    .Left = (((CObj(Application.OpenForms.Item(0)).pnlIcons.Left - TwipsToPixelsX(3600)) - TwipsToPixelsX(15)))
                     If Not (.Visible) Then
                         .Visible = True
                     End If
@@ -530,6 +534,7 @@ Module modSupport
     Public Declare Function GetSystemMenu Lib "user32" Alias "GetSystemMenu" (ByVal hwnd As Integer, ByVal bRevert As Integer) As Integer
     Public Declare Function RemoveMenu Lib "user32" Alias "RemoveMenu" (ByVal hMenu As Integer, ByVal nPosition As Integer, ByVal wFlags As Integer) As Integer
     Public Declare Function DrawMenuBar Lib "user32" Alias "DrawMenuBar" (ByVal hwnd As Integer) As Integer
+    Private Declare Function DestroyIcon Lib "user32" Alias "DestroyIcon" (ByVal hIcon As IntPtr) As Integer
     Public Declare Function AddFontResource Lib "gdi32" Alias "AddFontResourceA" (ByVal lpFileName As String) As Integer
     Public Declare Function BitBlt Lib "gdi32" Alias "BitBlt" (ByVal hDestDC As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal hSrcDC As Integer, ByVal xSrc As Integer, ByVal ySrc As Integer, ByVal dwRop As Integer) As Integer
     Public Declare Function GetDeviceCaps Lib "gdi32" Alias "GetDeviceCaps" (ByVal hdc As Integer, ByVal nIndex As Integer) As Integer
