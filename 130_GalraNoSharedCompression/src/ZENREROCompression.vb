@@ -120,7 +120,7 @@ Public Class ZENREROCompression
 
                 ' The password is set before AddFile so that it applies to the entry being
                 ' added.
-                zip.Password = sPassword
+                If Not String.IsNullOrEmpty(sPassword) Then zip.Password = sPassword
                 zip.AddFile(sFile)
                 zip.Save(sZipFile)
 
