@@ -508,7 +508,7 @@ LoadChartError:
 		End With
 		Exit Sub
 LoadChartError:
-		MsgBox(Err, TypeName(Me), "LoadChart")
+		MsgBox(Err.Description, MsgBoxStyle.OkOnly, TypeName(Me) & " LoadChart")
 	End Sub
 
 	''' <summary>
@@ -521,7 +521,7 @@ LoadChartError:
 		msYAxisFormat = sYAxisFormat
 		Exit Sub
 LoadChartError:
-		MsgBox(Err, TypeName(Me), "LoadChart")
+		MsgBox(Err.Description, MsgBoxStyle.OkOnly, TypeName(Me) & " LoadChart")
 	End Sub
 
 	Public Sub New()
