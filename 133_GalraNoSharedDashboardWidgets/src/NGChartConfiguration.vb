@@ -25,6 +25,7 @@ Public Class NGChartConfiguration
     ''' Equals the number of entries in maiChartTypes.
     ''' </summary>
     Private Const miChartTypeNum As Integer = 22
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 #End Region
 
 #Region " Events "
@@ -154,11 +155,11 @@ Public Class NGChartConfiguration
             .MMColorDialog()
             lColor = .ReturnColor
         End With
-        ' On cancel oColor is never assigned, yet the store and ColorChanged below still run, so
-        ' the selected series slot gets an empty Color.
+        ' On cancel the user is warned and nothing is stored or raised.
         If lColor = -16744256 Then   'cancel was pressed in color dialog 
             MsgBox("You have not successfully selected a color.  " &
                    "Please select a color.", MsgBoxStyle.Exclamation)
+            Exit Sub
         Else
             oColor = Color.FromArgb(lColor)
             txtColor.BackColor = oColor
@@ -407,7 +408,9 @@ Public Class NGChartConfiguration
             SetupCommandButton(cmdColor, "DRILLSMALL")
             SetupImage(imgImage, "COLORWHEEL")
             ' Depends on SetupImage having loaded imgImage just above.
-            Me.Icon = System.Drawing.Icon.FromHandle(CType(imgImage.Image, System.Drawing.Bitmap).GetHicon)
+            Dim hIcon As IntPtr = CType(imgImage.Image, System.Drawing.Bitmap).GetHicon
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            DestroyIcon(hIcon)
         Catch ex As Exception
             mcMisc.MMErrorMsg( _
                 Err, _
