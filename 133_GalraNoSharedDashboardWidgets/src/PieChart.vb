@@ -90,7 +90,7 @@ Public Class PieChart
         End With
         Exit Sub
 PROC_ERR:
-        MsgBox(Err, , TypeName(Me) & "LoadChart")
+        MsgBox(Err.Description, , TypeName(Me) & "LoadChart")
     End Sub
 
     Public Sub LabelFormat(ByVal sLabelFormat As String)
@@ -99,7 +99,7 @@ PROC_ERR:
         msLabelFormat = sLabelFormat
         Exit Sub
 PROC_ERR:
-        MsgBox(Err, , TypeName(Me) & "LoadChart")
+        MsgBox(Err.Description, , TypeName(Me) & "LoadChart")
     End Sub
 
     Public Property ToolTipColumn() As Integer
@@ -391,7 +391,7 @@ PROC_ERR:
             Dim d As New MethodInvoker(AddressOf FillListBox)
             Me.Invoke(d)
         Else
-            If mdsData.Tables.Count > 0 Then
+            If mdsData IsNot Nothing AndAlso mdsData.Tables.Count > 0 Then
                 dgData.DataSource = mdsData
                 ' Only the first table is shown. Its ToString is its TableName.
                 dgData.DataMember = mdsData.Tables(0).ToString
