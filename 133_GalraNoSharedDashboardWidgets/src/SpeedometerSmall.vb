@@ -45,6 +45,7 @@ Public Class SpeedometerSmall
         ' single gauge, scale and needle staying first.
         myRadialGauge = wSpeedometerSmall.Gauges(0)
         myMarker = myRadialGauge.Scales(0).Markers(0)
+        AddHandler wSpeedometerSmall.MouseMove, AddressOf SpeedometerSmall_MouseMove
 
     End Sub
 
