@@ -483,12 +483,12 @@ Partial Public Class MITAREXReportMisc
                 transSql(2) = New Components.Odbc.MITAREXTransTSType
                 transSql(1).Sql = "delete from " & sTblName
                 SQL = "insert into " & sTblName & " select patient_status_id from patient_status_mstr psm"
-                ' Same Nothing-or-empty rule as locations. In the else branch the where clause
-                ' names sPracticeTblName, but the from clause lists only patient_status_mstr.
+                ' Same Nothing-or-empty rule as locations. In the else branch sPracticeTblName
+                ' is added to the from clause and named in the where clause.
                 If sPracticeTblName = Nothing Then
                     SQL &= " where psm.practice_id = '" & mcMisc.PracticeID & "'"
                 Else
-                    SQL = SQL & " where psm.practice_id = " & sPracticeTblName & ".practice_id"
+                    SQL = SQL & ", " & sPracticeTblName & " where psm.practice_id = " & sPracticeTblName & ".practice_id"
                 End If
 
             Case 25   ' Guarantors 
