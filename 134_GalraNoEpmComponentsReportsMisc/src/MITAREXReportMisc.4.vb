@@ -98,7 +98,7 @@ ErrorHandler:
         ' Slot 1 holds the delete and slots 2 onward hold the inserts, so the delete runs first.
         ' With 3 messages, rows '0', '1' and '2' are inserted.
         ReDim mcODBCTS(mcSigEventX.EventMessages.Count + 1)
-        For iLcv = 0 To mcSigEventX.EventMessages.Count
+        For iLcv = 0 To mcSigEventX.EventMessages.Count + 1
             mcODBCTS(iLcv) = New MITAREXTransTSType
         Next
 
