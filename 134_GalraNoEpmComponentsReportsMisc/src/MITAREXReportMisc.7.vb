@@ -101,13 +101,8 @@ Partial Public Class MITAREXReportMisc
                 End If
             End If
 
-            ' The old rows are removed before the new batch is built. The same report_id is
-            ' then reused, so the replacement keeps the ID the caller passed in.
-            If Not KillReport(sID, sType, mcMisc.PracticeID) Then
-                mcMisc.ShowMessageBox("Internal reporting error.  Unable to replace saved report.", MsgBoxStyle.Information or MsgBoxStyle.OkOnly, "")
-
-                GoTo exitFunction
-            End If
+            ' The old rows are removed only after the new batch is built. The same report_id
+            ' is reused, so the replacement keeps the ID the caller passed in.
             sReportID = sID
         Else
             ' A new report's creator is the current user, and its create time is the database
@@ -508,6 +503,14 @@ Partial Public Class MITAREXReportMisc
                 Next tiRv
 
             End With
+
+            If sID <> Nothing Then
+                If Not KillReport(sID, sType, mcMisc.PracticeID) Then
+                    mcMisc.ShowMessageBox("Internal reporting error.  Unable to replace saved report.", MsgBoxStyle.Information or MsgBoxStyle.OkOnly, "")
+
+                    GoTo exitFunction
+                End If
+            End If
 
             'uses SqlPassThru if report server
             If mcODBC.ReportServer Then
