@@ -68,9 +68,9 @@ Partial Public Class MITAREXReportMisc
     sReportID = Replace(sReportID, "'", "''")
     sReportType = Replace(sReportType, "'", "''")
 
-    ' ReDim oTS(30) gives indexes 0 to 30. Statements use 1 to 30 and index 0 is never assigned,
+    ' ReDim oTS(32) gives indexes 0 to 32. Statements use 1 to 32 and index 0 is never assigned,
     ' so adding a statement means raising lCount.
-    lCount = 30
+    lCount = 32
     ReDim oTS(lCount)
     For i = 1 To UBound(oTS)
       oTS(i) = New MITAREXTransTSType
@@ -104,24 +104,26 @@ Partial Public Class MITAREXReportMisc
     End If
     oTS(16).Sql = "Delete from reports_emr where practice_id = '" & sPractice & "' and report_id = '" & sReportID & "'"
     ' Child rows are found through reports_emr.parent_report_id, so these statements must run
-    ' before slot 30 removes the child reports_emr rows. Child properties are matched on the
+    ' before slot 32 removes the child reports_emr rows. Child properties are matched on the
     ' parent's report type.
-    oTS(17).Sql = "Delete from report_properties where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "') and report_type_id = '" & sReportType & "'"
-    oTS(18).Sql = "Delete from report_columns where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(19).Sql = "Delete from report_sql_statements where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(20).Sql = "Delete from report_trans_type where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(21).Sql = "Delete from report_trans_type_columns where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(22).Sql = "Delete from report_filter_columns where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(23).Sql = "Delete from report_temp_tables where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(24).Sql = "Delete from report_temp_tables_data where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(25).Sql = "Delete from report_addendum_lines where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(26).Sql = "Delete from report_usrs_allwd_run where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(27).Sql = "Delete from report_usrs_allwd_modify where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(28).Sql = "Delete from report_sec_grp_allwd_run where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
-    oTS(29).Sql = "Delete from report_sec_grp_allwd_modify where practice_id = '" & sPractice & "' and report_id = (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(17).Sql = "Delete from report_properties where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "') and report_type_id = '" & sReportType & "'"
+    oTS(18).Sql = "Delete from report_columns where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(19).Sql = "Delete from report_sql_statements where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(20).Sql = "Delete from report_trans_type where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(21).Sql = "Delete from report_trans_type_columns where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(22).Sql = "Delete from report_filter_columns where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(23).Sql = "Delete from report_temp_tables where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(24).Sql = "Delete from report_temp_tables_data where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(25).Sql = "Delete from report_addendum_lines where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(26).Sql = "Delete from report_usrs_allwd_run where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(27).Sql = "Delete from report_usrs_allwd_modify where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(28).Sql = "Delete from report_sec_grp_allwd_run where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(29).Sql = "Delete from report_sec_grp_allwd_modify where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(30).Sql = "Delete from report_usrs_allwd_save where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
+    oTS(31).Sql = "Delete from report_sec_grp_allwd_save where practice_id = '" & sPractice & "' and report_id in (select report_id from reports_emr where parent_report_id = '" & sReportID & "')"
     ' This must stay last, because every child statement above looks up the child ids through
     ' these rows.
-    oTS(30).Sql = "Delete from reports_emr where practice_id = '" & sPractice & "' and parent_report_id = '" & sReportID & "'"
+    oTS(32).Sql = "Delete from reports_emr where practice_id = '" & sPractice & "' and parent_report_id = '" & sReportID & "'"
 
 
     ' Both branches send the same batch with the same flags and differ only in the connection
