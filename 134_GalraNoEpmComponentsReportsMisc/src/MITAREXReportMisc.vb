@@ -886,10 +886,11 @@ Partial Public Class MITAREXReportMisc
                     ' Comparing a String with Nothing treats Nothing as an empty string, so an
                     ' empty override also leaves the current duration in place.
                     If (sOverrideDuration <> Nothing) Then
-                        ' sDuration is reset only when the next event row is read, so an
-                        ' override found for one resource stays in effect for the later
-                        ' resources and locations of the same event.
+                        ' An override applies only to this resource. Other resources use the
+                        ' event's own duration.
                         sDuration = sOverrideDuration
+                    Else
+                        sDuration = asEventData(2, lEventRow)
                     End If
                     '===============
                     'for each resource execute proc 
@@ -963,9 +964,10 @@ Partial Public Class MITAREXReportMisc
         Exit Function
 
 ErrorHandler:
-        ' After the message, the function returns whatever status was last assigned, which may
-        ' be -1 from an earlier step.
+        ' After the message, the function returns 0, so an earlier -1 does not let the run
+        ' continue.
         mcMisc.MMErrorMsg(VB.Err, TypeName(Me), "ExecFirstThirdAvailAppointment")
+        ExecFirstThirdAvailAppointment = 0
     End Function
 
 End Class
