@@ -529,6 +529,11 @@ Partial Friend Class frmReportHeadFoot
                     .ForeColor = System.Drawing.Color.FromName(sFore)
                     .Enabled = bToggle
                 End With
+                With cboFooterDateTime
+                    .BackColor = System.Drawing.Color.FromName(sBack)
+                    .ForeColor = System.Drawing.Color.FromName(sFore)
+                    .Enabled = bToggle
+                End With
             Case Else
                 Exit Sub
         End Select
