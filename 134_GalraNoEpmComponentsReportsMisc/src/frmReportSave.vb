@@ -39,6 +39,7 @@ Friend Class frmReportSave
     Private mbDirty As Boolean
     Private mbNotification As Boolean
     Private mbEHRReport As Boolean
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     ''' <summary>
     ''' The dirty property
     ''' </summary>
@@ -127,7 +128,11 @@ Friend Class frmReportSave
     Private Sub MMFormUseObjects()
         Images.MITAREXImages.SetupCommandButton(cmdOK, "")
         Images.MITAREXImages.SetupCommandButton(cmdCancel, "")
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgForm.Image, System.Drawing.Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgForm.Image, System.Drawing.Bitmap).GetHicon()
+        Using oIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(oIcon.Clone(), System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
         'Init strings used for security
         msRunUsers = String.Empty
         msRunSecGroups = String.Empty
@@ -739,7 +744,7 @@ Friend Class frmReportSave
                 cboAllowedSave.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(lblAllowedToSave.Top) + VB6.PixelsToTwipsY(lblAllowedToSave.Height) - 30)
 
             ElseIf Not lblAllowedToRun.Visible And lblAllowedToModify.Visible Then
-                lblAllowedToSave.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(cboAllowedModify.Top) + VB6.PixelsToTwipsY(cboAllowedModify.Height) + 15)
+                lblAllowedToSave.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(cboAllowedModify.Top) + VB6.PixelsToTwipsY(cboAllowedModify.Height) + 75)
                 cboAllowedSave.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(lblAllowedToSave.Top) + VB6.PixelsToTwipsY(lblAllowedToSave.Height) - 30)
             ElseIf Not lblAllowedToRun.Visible And Not lblAllowedToModify.Visible Then
                 lblAllowedToSave.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(cboType.Top) + VB6.PixelsToTwipsY(cboType.Height) + 75)
