@@ -30,6 +30,10 @@ Friend Class frmReportOptions
     Private msReportOrigName As String ' Original report name below from saved docs
     Private sReportOriginName As New Components.Reports.Properties.MITAREXRptProperties
 
+    <System.Runtime.InteropServices.DllImport("user32.dll")>
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
     Public Property Dirty() As Boolean
         Get
             Return mbDirty
@@ -343,7 +347,9 @@ Friend Class frmReportOptions
         MITAREXImages.SetupImage(imgForm, "RPTOPTIONS")
         ' This relies on SetupImage having put a Bitmap into imgForm. Any other image type fails
         ' the cast.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgForm.Image, System.Drawing.Bitmap).GetHicon) 'Image to icon
+        Dim hIcon As IntPtr = CType(imgForm.Image, System.Drawing.Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon) 'Image to icon
+        DestroyIcon(hIcon)
 
         MMSelectOptions()
 
