@@ -1334,7 +1334,9 @@ ErrorHandler:
 
         oTrans = Nothing
 
-        Return frmTmp.ApptCanceled
+        Dim bCanceled As Boolean = frmTmp.ApptCanceled
+        frmTmp.Dispose()
+        Return bCanceled
 
     End Function
 
@@ -2493,7 +2495,7 @@ ErrorHandler:
             .Trans = "delete"
             .Table = "appt_slot_templates"
             .Where = "where practice_id = '" & mcMisc.PracticeID _
-                   & "' and appt_template_id in (select resource_id from resource_templates where practice_id = '" & mcMisc.PracticeID _
+                   & "' and appt_template_id in (select appt_template_id from resource_templates where practice_id = '" & mcMisc.PracticeID _
                    & "' and resource_id = '" & sResourceID & "')"
         End With
 
