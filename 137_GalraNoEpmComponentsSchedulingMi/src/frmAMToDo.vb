@@ -132,13 +132,17 @@ Friend Class frmAMToDo
 			End If
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 			
+			mbDirty = True
 			If myMode = ngModeNew Then
 				SQL(mmSQLInsert)
 			Else
 				
 				SQL(mmSQLUpdate)
 			End If
-			mbDirty = False
+			If mbDirty Then
+				System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+				Exit Sub
+			End If
 			' Asks the task view to refresh so it shows the saved item.
 			mcPlaybook.MMPostMessage(Epm.Components.Playbook.QBCalls.mmWRRefreshToDoList, Me)
 			Me.Hide
@@ -295,6 +299,7 @@ Friend Class frmAMToDo
 				End If
 				
 				iRetVal = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
+				If iRetVal = -1 Then mbDirty = False
 				
 			Case mmSQLUpdate
 				
@@ -330,6 +335,7 @@ Friend Class frmAMToDo
 				End If
 				mcTrans.Where = "where user_id = '" & Replace(mcMisc.User, "'", "''") & "' and todo_id = '" & Replace(msToDoID, "'", "''") & "'"
 				iRetVal = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
+				If iRetVal = -1 Then mbDirty = False
 				
 			Case mmSQLSelect
 				
