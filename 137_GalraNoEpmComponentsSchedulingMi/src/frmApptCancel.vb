@@ -37,6 +37,7 @@ Partial Friend Class frmApptCancel
 	''' Same role as mbNotGroupedList, for lstGrouped and chkCancelLinked.
 	''' </summary>
 	Private mbGroupedList As Boolean = False
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As System.IntPtr) As Boolean
 	'Init the form with the mcmisc object so the calling project can pass in the object. The object is needed
 	'access to module level functions.
 	Public Sub New(ByVal oMisc As GalraNo.Epm.Components.Misc.MITAREXMisc, ByVal oODBC As GalraNo.Epm.Components.Odbc.NGEPMCDB, ByVal oPlaybook As GalraNo.Epm.Components.Playbook.MITAREXPlayBook)
@@ -115,7 +116,9 @@ Partial Friend Class frmApptCancel
 		' SetupImage must run before the next line, which builds the window icon from
 		' imgForm.Image and requires it to be a Bitmap.
 		Call GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(imgForm, "APPTCANCEL")
-		Me.Icon = System.Drawing.Icon.FromHandle(CType(imgForm.Image, System.Drawing.Bitmap).GetHicon)
+		Dim hIcon As System.IntPtr = CType(imgForm.Image, System.Drawing.Bitmap).GetHicon
+		Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+		DestroyIcon(hIcon)
 	End Sub
 	Public Overloads Sub MMProcessMessage(ByRef MsgID As GalraNo.Epm.Components.Playbook.QBCalls, ByRef objCaller As Object, ByVal ParamArray avParms() As Object)
 	End Sub
@@ -277,7 +280,7 @@ Partial Friend Class frmApptCancel
 						.Columns = "appt_id"
 						' No appt_id filter here, so this set also includes the appointment the
 						' dialog was opened for.
-						.Where = "where practice_id = '" & SqlText(mcMisc.PracticeID) & "' and appt_link_id = '" & SqlText(msApptLinkID) & "' and cancel_ind <> 'Y' and appt_kept_ind <> 'Y' "
+						.Where = "where practice_id = '" & SqlText(mcMisc.PracticeID) & "' and appt_link_id = '" & SqlText(msApptLinkID) & "' and (cancel_ind IS NULL or cancel_ind <> 'Y') and appt_kept_ind <> 'Y' "
 					End With
 					liRetVal = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, MorestsArray, miNumCols, mlNumRows))
 					If blnSuccess20 = False Then
@@ -710,7 +713,9 @@ Partial Friend Class frmApptCancel
                 End If
                 With mclstGrouped
                     Dim lIndex As Short = .ListIndex
-                    If .Checked(Index) Then
+                    If mbGroupedList Then
+                        ' Already toggled above.
+                    ElseIf .Checked(Index) Then
                         .Checked(Index) = False
                     Else
                         .Checked(Index) = True
@@ -723,6 +728,7 @@ Partial Friend Class frmApptCancel
                 Else
                     chkCancelLinked.CheckState = System.Windows.Forms.CheckState.Unchecked
                 End If
+                mbGroupedList = False
         End Select
     End Sub
     ''' <summary>
@@ -762,7 +768,9 @@ Partial Friend Class frmApptCancel
 
                 With mclstNotGrouped
                     Dim lIndex As Short = .ListIndex
-                    If .Checked(Index) Then
+                    If mbNotGroupedList Then
+                        ' Already toggled above.
+                    ElseIf .Checked(Index) Then
                         .Checked(Index) = False
                     Else
                         .Checked(Index) = True
