@@ -112,13 +112,17 @@ Friend Class frmApptConfirm
         End With
     End Sub
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub MMFormUseObjects()
         'Set background image and button/object pictures in data bank
         MITAREXImages.SetupCommandButton(Me.cmdOK, String.Empty)
         MITAREXImages.SetupCommandButton(Me.cmdCancel, String.Empty)
         ' The form icon is built from this picture, so SetupImage must run before the icon line.
         MITAREXImages.SetupImage(imgForm, "APPTCONFIRM")
-        Me.Icon = Icon.FromHandle(CType(Me.imgForm.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(Me.imgForm.Image, Bitmap).GetHicon
+        Me.Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+        DestroyIcon(hIcon)
     End Sub
 
     Public Sub MMProcessMessage(ByRef MsgID As QBCalls, ByRef objCaller As Object, ByVal ParamArray avParms() As Object)
@@ -314,8 +318,8 @@ Friend Class frmApptConfirm
                 If mclstGrouped.Checked(i) Then
                     iLoop = iLoop + 1
                     aoSQL(iLoop2 + iLoop).Sql = "update appointments set confirm_ind = 'Y' where practice_id = '" & SqlText(CStr(mcMisc.PracticeID)) & "' and appt_id = '" & SqlText(mclstGrouped.TextMatrix(i, 5, Nothing)) & "' and appt_link_id = '" & SqlText(msApptLinkID) & "' and enc_id is null "
-                    iLoop2 = iLoop2 + 1
                     aoSQL(iLoop2 + iLoop).Signature = SignatureFormat.NoSignature
+                    iLoop2 = iLoop2 + 1
 
                 End If
             Next i
