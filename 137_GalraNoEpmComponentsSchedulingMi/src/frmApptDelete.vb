@@ -381,6 +381,9 @@ Friend Class frmApptDelete
                            .Table = "appointments"
                            .Columns = "appt_id"
                            .Where = "where practice_id = '" & mcMisc.PracticeID & "' and " & "appt_link_id = '" & msApptLinkID & "'"
+                           If (Not bDoChain And msChainID <> vbNullString) Then
+                               .Where = .Where & " and (appt_chain_id IS NULL or appt_chain_id <> '" & msChainID & "')"
+                           End If
                        End With
 
                        iMsg = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, sCSQL, miNumCols, mlNumRows))
@@ -451,7 +454,7 @@ Friend Class frmApptDelete
                            End With
                        Next
 
-                       iOffset = iOffset + 1
+                       iOffset = iOffset + UBound(sASQL, 2)
                    Else
                        iOffset = 4
                    End If
@@ -482,6 +485,9 @@ Friend Class frmApptDelete
                        Next
                    End If
                    iMsg = mcMisc.Process(mcODBC.DBExecManyTS(adRPC))
+                   For iLoop = 1 To UBound(adRPC)
+                       adRPC(iLoop) = New MITAREXTransTSType
+                   Next
 
                    If Not bDoChain And bUnlinkChain Then
                        With mcTrans
@@ -527,7 +533,7 @@ Friend Class frmApptDelete
                        For iLoop = 0 To lstGrouped.ListCount - 1
                            liIndex = iLoop
                            If (mclstGrouped.Checked(liIndex)) Then
-                               lAppt = adRPC(iLoop + iOffset).Procedure
+                               lAppt = adRPC(iSQLCount + iOffset).Procedure
                                With lAppt
                                    .ProcedureName = "ng_update_slot_from_appt"
                                    .AddParmVar("pi_practice_id", mcMisc.PracticeID, TransTypeFormat.mmFormatText)
