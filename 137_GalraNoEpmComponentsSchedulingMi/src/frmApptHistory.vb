@@ -21,6 +21,7 @@ Partial Class frmApptHistory
 	Private mlNumRows As Integer
 	Private mbMultiLocation As Boolean
     Private mbColumnPreferencesDirty As Boolean
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     ''' <summary>
     ''' Load uses these services, so they must be assigned before Go shows the form.
     ''' </summary>
@@ -487,7 +488,11 @@ LoadApptHistoryErr:
 		MITAREXImages.SetupCommandButton(cmdClose, "")
 		MITAREXImages.SetupImage(imgForm, "RESCHEDHIST")
 		' imgForm.Image must be a Bitmap by now, or the cast fails.
-		Me.Icon = System.Drawing.Icon.FromHandle(CType(imgForm.Image, Bitmap).GetHicon)
+		Dim hIcon As IntPtr = CType(imgForm.Image, Bitmap).GetHicon
+		Using oTmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+			Me.Icon = CType(oTmpIcon.Clone(), System.Drawing.Icon)
+		End Using
+		DestroyIcon(hIcon)
 	End Sub
 	
 End Class
