@@ -101,6 +101,10 @@ Partial Friend Class frmApptLink
     Private mclstListing As MITAREXListBox
     Private mnuPopup As MITAREXPopupMenuList
 
+    <System.Runtime.InteropServices.DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
     ' Setup Standard  Form Objects: Buttons, Labels, etc  
     ' Adds Image(s) to Form, Assigns Buttons to ImageLists which "screenscrape" the graphics from
     '
@@ -111,7 +115,11 @@ Partial Friend Class frmApptLink
         MITAREXImages.SetupCommandButton(cmdOK, "")
 
         MITAREXImages.SetupImage(imgForm, "ENCOUNTERAPPTLINK")
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgForm.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgForm.Image, System.Drawing.Bitmap).GetHicon
+        Using oIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(oIcon.Clone(), System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
         'Popup menu which is shown on right click
         With mnuPopup
             ' Popup Menu
