@@ -45,6 +45,8 @@ Public Class MultiEncAddInsurance
 	''' </summary>
 	Private Const mmColumnCount As Short = 13
 
+	Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
 #End Region
 
 #Region "   Private Variables               "
@@ -167,7 +169,9 @@ ErrHandler:
 		End With
 
 		' Needs imgForm.Image, so SetupImage must run first.
-		Me.Icon = Icon.FromHandle((CType(imgForm.Image, Bitmap).GetHicon))
+		Dim hIcon As IntPtr = CType(imgForm.Image, Bitmap).GetHicon
+		Me.Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+		DestroyIcon(hIcon)
 
 		' Replaces the instance created at declaration, so every later call works on the visible
 		' designer list.
@@ -495,6 +499,7 @@ ErrHandler:
 					Case mmDeselectAll
 						mclstEncounters.CheckAll(False)
 				End Select
+				cmdAddIns.Enabled = mclstEncounters.CheckedCount <> 0
 			End With
 		End If
 

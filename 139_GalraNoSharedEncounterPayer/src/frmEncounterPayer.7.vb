@@ -274,6 +274,7 @@ BuildMenu_Error:
         gcMisc.MMErrorMsg(Err, TypeName(Me), "BuildMenu")
         GoTo BuildMenu_Exit
 	End Sub
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 	Private Sub InitForm()
 
 		'Close All Encounters Button Pic
@@ -334,7 +335,9 @@ BuildMenu_Error:
 		lstPayers.DragIcon = pDrag
 		lstRelations.DragIcon = pDrag
 
-		Icon = System.Drawing.Icon.FromHandle(CType(imgIns.Image, System.Drawing.Bitmap).GetHicon())
+		Dim hIcon As IntPtr = CType(imgIns.Image, System.Drawing.Bitmap).GetHicon()
+		Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+		DestroyIcon(hIcon)
 
 		' Copay cache: row 1 holds the person_payer_id, row 2 the copay and row 3 the exempt flag,
 		' one column per insurance. Column 0 is never filled and entries start at column 1.
