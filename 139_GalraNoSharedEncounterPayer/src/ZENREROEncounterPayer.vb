@@ -728,6 +728,7 @@ Public Class ZENREROEncounterPayer
             ' run after the Misc block.
             If (gcSecurity.LoginByPass(gcMisc.User, gcMisc.PracticeID) = False) Then
                 gcMisc.ShowMessageBox("Internal coding error." & vbCrLf & "Unable to access security module.", MsgBoxStyle.Exclamation, "")
+                gcSecurity = Nothing
                 Exit Function
             End If
             mbDestroyObjectsVarSet = True
