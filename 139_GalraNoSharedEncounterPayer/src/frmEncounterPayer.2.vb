@@ -343,7 +343,7 @@ ErrHandler:
                 .Columns = "enc_status"
                 .Where = "where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and enc_id = '" & Replace(msEncounterID, "'", "''") & "'"
             End With
-            iReturn = gcMisc.Process(gcODBC.DBLoadArray(mtTrans, tArray, miNumCols, mlNumRows, Nothing))
+            iReturn = gcMisc.Process(gcODBC.DBLoadArray(Ttrans, tArray, miNumCols, mlNumRows, Nothing))
             If mlNumRows > 0 Then
                 ' An enc_status of "I" skips the charge check and returns False.
                 If Trim(tArray(1, 1)) <> "I" Then
