@@ -151,7 +151,7 @@ Partial Friend Class frmEncounterPayer
                     If Trim(masSQLData(18, iRow)) = "Y" Then c.CellPicture(lLocalRow, COLUMN_BASE + 5, vbNullString) = pLeaf
 
                     If Trim(masSQLData(20, iRow)) = "Y" Or Trim(masSQLData(21, iRow)) = "Y" Or Trim(masSQLData(22, iRow)) = "Y" Or Trim(masSQLData(23, iRow)) = "Y" Or Trim(masSQLData(24, iRow)) = "Y" Or Trim(masSQLData(25, iRow)) <> vbNullString Or Trim(masSQLData(26, iRow)) <> vbNullString Or Trim(masSQLData(27, iRow)) <> vbNullString Or Trim(masSQLData(28, iRow)) <> vbNullString Or Trim(masSQLData(29, iRow)) <> vbNullString Or Trim(masSQLData(30, iRow)) = "Y" Or Trim(masSQLData(32, iRow)) <> vbNullString Or Trim(masSQLData(31, iRow)) <> vbNullString Or Trim(masSQLData(33, iRow)) <> vbNullString Then
-                        c.CellPicture(lLocalRow, COLUMN_BASE + 20, vbNullString) = pLeaf
+                        c.CellPicture(lLocalRow, COLUMN_BASE + 7, vbNullString) = pLeaf
                     End If
 
                     If Trim(masSQLData(34, iRow)) <> "N" Or Trim(masSQLData(35, iRow)) <> "N" Then
