@@ -29,6 +29,7 @@ Partial Friend Class frmEncounterPayer
 		Dim sPayerName As String
 		Dim sInsType As String
 		Dim oCMN As NGEPMCMN
+		Dim nLevel As Short
 
 		' When the list is empty, ListIndex stays -1 and the menu offers only patient information.
 		If (mclstRelations.ListIndex = -1 And mclstRelations.ListCount > 0) Then
@@ -56,24 +57,26 @@ Partial Friend Class frmEncounterPayer
 					End If
 				End If
 
-				.Item(1).Enabled = (mclstRelations.ItemLevel(i) = 0)
+				If i >= 0 Then nLevel = mclstRelations.ItemLevel(i)
+
+				.Item(1).Enabled = (nLevel = 0)
 
 				' A ninth field of "N" disables Insurance Information, Authorization and Referral
 				' for this row.
-				sPayerName = gcMisc.StringParse(mclstRelations.ItemDataString(i), vbLf, 9)
+				If i >= 0 Then sPayerName = gcMisc.StringParse(mclstRelations.ItemDataString(i), vbLf, 9)
 
 				.AddItem("Open &Insurance Information...", 0, True, True)
-				.Item(2).enabled = (mclstRelations.ItemLevel(i) = 1 And Not (sPayerName = "N"))
+				.Item(2).enabled = (nLevel = 1 And Not (sPayerName = "N"))
 
 				.AddItem(.mmSeparator, 0, True, True)
 
 				.Item(3).enabled = (True)
 
 				.AddItem("&Authorization...", 0, True, True)
-				.Item(4).enabled = (mclstRelations.ItemLevel(i) = 1 And Not (sPayerName = "N"))
+				.Item(4).enabled = (nLevel = 1 And Not (sPayerName = "N"))
 
 				.AddItem("&Referral...", 0, True, True)
-				.Item(5).enabled = (mclstRelations.ItemLevel(i) = 1 And Not (sPayerName = "N"))
+				.Item(5).enabled = (nLevel = 1 And Not (sPayerName = "N"))
 
 				.AddItem(.mmSeparator, 0, True, True)
 
@@ -87,10 +90,10 @@ Partial Friend Class frmEncounterPayer
 
 				If Mode <> mmModeLab Then
 					.AddItem("&CMN...", 0, True, True)
-					.Item(9).enabled = Not (mclstRelations.ItemLevel(i) = 0)
+					.Item(9).enabled = Not (nLevel = 0)
 				End If
 
-				If mclstRelations.ItemLevel(i) = 0 Then
+				If nLevel = 0 Then
 					.Item(2).enabled = False
 				End If
 
@@ -253,6 +256,7 @@ Partial Friend Class frmEncounterPayer
 					End With
 					InitPass(oCMN)
 					oCMN.ShowDialog()
+					oCMN.Dispose()
 					oCMN = Nothing
 
 			End Select
