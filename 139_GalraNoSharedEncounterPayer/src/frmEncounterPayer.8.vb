@@ -131,12 +131,13 @@ GetPayerReleaseOfInfoErr:
         If lNumRows = 0 Then
             Return False
         End If
+        VerifyEncounterPerson = True
 
 VerifyEncounterPersonExit:
         Erase sSQLData
         mcTrans = Nothing
 
-        Return True 'return value
+        Return VerifyEncounterPerson 'return value
 
 VerifyEncounterPersonErr:
         gcMisc.MMErrorMsg(Err, TypeName(Me), "VerifyEncounterPerson")
