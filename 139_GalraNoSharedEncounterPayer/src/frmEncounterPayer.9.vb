@@ -361,14 +361,15 @@ Partial Friend Class frmEncounterPayer
                                 ' ToShortDateString renders the request date in the current
                                 ' culture's short date form.
                                 lblTip(3).Text = "Elig Req " & CDate(VB6.Format(sReqDate, "MM/DD/YYYY")).ToShortDateString
-                                ' Status codes other than A, V and M assign nothing here, so this
-                                ' label keeps whatever text it held before.
+                                ' Status codes other than A, V and M leave this label blank.
                                 If sStatus = "A" Then
                                     lblTip(2).Text = "Status Active"
                                 ElseIf sStatus = "V" Then
                                     lblTip(2).Text = "Status Inactive"
                                 ElseIf sStatus = "M" Then
                                     lblTip(2).Text = "Status Mixed"
+                                Else
+                                    lblTip(2).Text = String.Empty
                                 End If
                                 lblTip(0).Text = String.Empty
                                 lblTip(1).Text = String.Empty
