@@ -26,6 +26,7 @@ Partial Friend Class frmEncounterPayer
         If mbPreList Then
             If mbAutoFlow Then
                 Close()
+                GoTo exit_Handler
             Else
                 GoTo exit_Handler
             End If
