@@ -592,7 +592,7 @@ Friend Module modEncPayer
         ' makes the loop reach the last column.
         If bJustData = True And bAllColumns = True Then
             iCols = iCols + 1
-            ReDim asDataArray(iCols, lRows)
+            ReDim asDataArray(iCols - 1, lRows)
         Else
             ReDim asDataArray(iCols - 1, lRows)
         End If
@@ -740,13 +740,13 @@ PreExitNow:
 
             tSelect.Trans = "Select"
 
-            tSelect.Table = "encounter_payer ep LEFT JOIN person p on p.person_id = ep.insured_person_id " & _
+            tSelect.Table = "encounter_payer ep LEFT JOIN person per on per.person_id = ep.insured_person_id " & _
                     "LEFT JOIN person_relationship pr on pr.related_person_id = ep.person_id and pr.person_id = ep.insured_person_id, " & _
                     "person_payer pp, payer_mstr pm "
 
             tSelect.Columns = "pp.payer_id, pp.person_id, pp.person_payer_id, " & _
                               "pp.employer_id, 0, '', pp.payer_name, " & _
-                              "p.first_name, p.last_name, " & _
+                              "per.first_name, per.last_name, " & _
                               "'Patient', 0, 'N', NULL, isnull(pp.default_payer_date,'') "
 
             If bAllColumns = True Then
@@ -849,7 +849,7 @@ PreExitNow:
         iNewRow = 0
         If bJustData = True And bAllColumns = True Then
             iCols = iCols + 1
-            ReDim asDataArray(iCols, lRows)
+            ReDim asDataArray(iCols - 1, lRows)
         Else
             ReDim asDataArray(iCols - 1, lRows)
         End If
