@@ -33,7 +33,7 @@ Module modODBCLayer
 				' Only the bare file name is kept here; the full path goes to gcMisc.
 				gsINIFileName = ngINIFileName
 			Else
-				gcMisc.ShowMessageBox("Unable to locate " & sINIFileName & ".", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Encounter Payer")
+				gcMisc.ShowMessageBox("Unable to locate " & ngINIFileName & ".", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Encounter Payer")
 				Exit Function
 			End If
 			gcMisc.IniFileName = sINIFileName
