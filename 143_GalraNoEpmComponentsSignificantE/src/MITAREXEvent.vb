@@ -252,10 +252,14 @@ Public Class MITAREXEvent
                     ' is empty. For the statement IDs that still reads Parent, and any failure
                     ' there is swallowed by On Error Resume Next. The two tests exclude each other
                     ' because SourceType yields one value per read.
-                    If (Not String.IsNullOrEmpty(Me.msSourceNbr)) And Me.SourceType = EventSourceTypeConstants.mmEventSourceTypeAccount Then
+                    Dim bAccountSuffix As Boolean = False
+                    Dim bEncounterSuffix As Boolean = False
+                    bAccountSuffix = (Not String.IsNullOrEmpty(Me.msSourceNbr)) And Me.SourceType = EventSourceTypeConstants.mmEventSourceTypeAccount
+                    bEncounterSuffix = (Not String.IsNullOrEmpty(Me.msSourceNbr)) And Me.SourceType = EventSourceTypeConstants.mmEventSourceTypeEncounter
+                    If bAccountSuffix Then
                         mvMessage = mvMessage & " - Account Nbr: " & Me.msSourceNbr
                     End If
-                    If (Not String.IsNullOrEmpty(Me.msSourceNbr)) And Me.SourceType = EventSourceTypeConstants.mmEventSourceTypeEncounter Then
+                    If bEncounterSuffix Then
                         mvMessage = mvMessage & " - Encounter Nbr: " & Me.msSourceNbr
                     End If
                     Exit Select
@@ -605,8 +609,8 @@ Public Class MITAREXEvent
 
         If Len(Trim(CStr(vEncounterStatus))) = 1 Then
             ' Only a value that is one character long after trimming reaches the lookup; the key
-            ' is the value converted with CStr.
-            ExpandEncounterStatus = (gcEncounterStatusDescs.Item(CStr(vEncounterStatus)))
+            ' is the value converted with CStr and trimmed.
+            ExpandEncounterStatus = (gcEncounterStatusDescs.Item(Trim(CStr(vEncounterStatus))))
         Else
             ' Longer values are kept as they are, so passing an existing description in does not
             ' trigger a second lookup.
