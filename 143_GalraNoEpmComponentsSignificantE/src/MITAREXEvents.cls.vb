@@ -118,7 +118,7 @@ L1:
             With mcTrans
                 .Init()
                 .Trans = "select"
-                .Table = "sig_events"
+                .Table = "sig_events s"
                 .Columns = "count(sig_id)"
                 .Where = BuildWhereClause()
             End With
@@ -411,10 +411,10 @@ L1:
                             If iRslt = -1 Then
                                 lErrCode = Val(cpStatement(1).Procedure.Parm("po_result_code").ParmValue)
                                 sssErrMessage = cpStatement(1).Procedure.Parm("po_result_message").ParmValue
+                                ' Dirty is cleared only when the insert succeeded, so a later
+                                ' Save does not resend this event.
+                                If lErrCode = 0 Then .Dirty = False
                             End If
-                            ' Dirty is cleared whatever DBExecManyTS returned, so a later Save
-                            ' does not resend this event.
-                            .Dirty = False
                         End If
                         ' Runs for every dirty event with a positive ID, including ones
                         ' EventStatus found inactive, so the audit service also receives events
