@@ -89,7 +89,8 @@ Exit4:
 AddErr:
         If Err.Number = 457 Then
             objNewMember = mcolLayers.Item(vKey)
-            Resume Next
+            Add = objNewMember
+            Resume Exit4
         End If
 
         Add = Nothing
