@@ -37,6 +37,7 @@ Public Class MITAREXSigEvents
         Me.New()
         gcMisc = oMisc
         gcODBC = oODBC
+        MMODBC = oODBC
     End Sub
 
     ''' <summary>
