@@ -86,8 +86,8 @@ LocalExit:
 
 LocalError:
         If Err.Number = 457 Then
-            objNew = mcolSourceIDs.Item(vKey)
-            Resume Next
+            Add = mcolSourceIDs.Item(vKey)
+            Resume LocalExit
         End If
 
         Add = Nothing
