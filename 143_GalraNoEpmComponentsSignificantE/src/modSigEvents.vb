@@ -54,7 +54,7 @@ Module modSigEvents
         ' vResultsArray(1, 3) becomes the key and vResultsArray(2, 3) the item.
         Dim vResultsArray(,) As String
 
-100:    On Error GoTo procCleanUp
+100:    On Error GoTo procError
 102:    vResultsArray = Nothing
 
 104:    If gcEncounterStatusDescs Is Nothing Then
@@ -84,7 +84,7 @@ Module modSigEvents
 136:        End If
 138:    End If
 
-' Every error in this routine jumps here, as does normal completion, so the array and the
+' Every error in this routine reaches here through procError, as does normal completion, so the array and the
 ' transaction object are released either way. An error from a duplicate code part way through the
 ' loop leaves the rows added so far in place. Because the count is then above zero, later calls do
 ' not reload. Collection keys compare without regard to case, so codes that differ only in case
