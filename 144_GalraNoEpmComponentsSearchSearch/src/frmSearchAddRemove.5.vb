@@ -40,7 +40,7 @@ Partial Friend Class frmSearchAddRemove
             .TransWhereBase2 = "where tw.practice_id = sg.practice_id and ugx.user_id = " & mcMisc.User & " and " & "ugx.group_id = sg.group_id and sg.practice_id = p.practice_id "
 
             .TransMaxRecords = 30
-            .SearchColumn = 2
+            .SearchColumn = 4
             .Go()
         End With
     End Sub
