@@ -294,14 +294,14 @@ Partial Friend Class frmSearchAddRemove
 					.TransUnion = True
 					.TransTables = "location_mstr l, practice_location_xref pl, user_location_preferences ulp "
 					.TransColumns = "l.location_id, l.delete_ind, l.location_name, ulp.seq_nbr, '(P)' "
-					.TransWhereBase = "Where pl.practice_id = '" & mcMisc.PracticeID & "' and pl.practice_id = ulp.practice_id and pl.location_id = l.location_id and pl.location_id = ulp.location_id and ulp.user_id = " & mcMisc.User & " and ulp.delete_ind <> 'Y'"
+					.TransWhereBase = "Where pl.practice_id = '" & mcMisc.PracticeID & "' and pl.practice_id = ulp.practice_id and pl.location_id = l.location_id and pl.location_id = ulp.location_id and ulp.user_id = " & mcMisc.User & " and (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y')"
 					.TransTables2 = "location_mstr l, practice_location_xref pl "
 					' The constants stand in for seq_nbr and the marker so that the non-preferred
 					' rows line up with the five columns of the first half.
 					.TransColumns2 = "l.location_id, l.delete_ind, l.location_name, 9999, '.' "
 					' The NOT IN subquery keeps locations that already appear in the first half
-					' out of the second one. It also counts preference rows whose delete_ind is
-					' NULL, while the first half's "ulp.delete_ind <> 'Y'" leaves those rows out.
+					' out of the second one. Both halves treat preference rows whose delete_ind
+					' is NULL as not deleted.
 					.TransWhereBase2 = "Where pl.practice_id = '" & mcMisc.PracticeID & "' and pl.location_id = l.location_id and l.location_id not in (select location_id from user_location_preferences ulp where ulp.practice_id = '" & mcMisc.PracticeID & "' and (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y') and ulp.user_id = " & mcMisc.User & ")"
 					.TransOrderBy2 = "3,2"
 					.ColumnDeleteInd(1) = True
@@ -374,7 +374,7 @@ Partial Friend Class frmSearchAddRemove
 					.TransColumns = "pm.service_item_lib_id, service_item_id, description"
 					' msServiceDate is compared as text with eff_date and exp_date, so it must be
 					' in the same format as the stored values.
-					.TransWhereBase = "WHERE (service_item_mstr.delete_ind IS NULL OR service_item_mstr.delete_ind <> 'Y' and service_item_mstr.eff_date <= '" & msServiceDate & "' and service_item_mstr.exp_date >= '" & msServiceDate & "') and (pm.practice_id = '" & mcMisc.PracticeID & "' and pm.service_item_lib_id = service_item_mstr.service_item_lib_id )"
+					.TransWhereBase = "WHERE ((service_item_mstr.delete_ind IS NULL OR service_item_mstr.delete_ind <> 'Y') and service_item_mstr.eff_date <= '" & msServiceDate & "' and service_item_mstr.exp_date >= '" & msServiceDate & "') and (pm.practice_id = '" & mcMisc.PracticeID & "' and pm.service_item_lib_id = service_item_mstr.service_item_lib_id )"
 					.TransMaxRecords = 50
 					.SearchColumn = 1
 					.Go()
@@ -462,7 +462,7 @@ Partial Friend Class frmSearchAddRemove
 					.BypassCount = True
 					.TransTables = "icd9cm_code_mstr"
 					.TransColumns = "icd9cm_code_id, description"
-					.TransWhereBase = "Where (delete_ind IS NULL OR delete_ind <> 'Y')"
+					.TransWhereBase = "Where (delete_ind IS NULL OR delete_ind <> 'Y') AND icd9cm_code_type = '" & If(meMode = AddRemoveSearchMode.ngICD9, "D", "P") & "' "
 					.TransMaxRecords = 50
 					.SearchColumn = 0
 					.Go()
@@ -1407,9 +1407,9 @@ Partial Friend Class frmSearchAddRemove
 					' A preference decides whether cases are scoped to the enterprise or to the
 					' practice.
 					If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntCaseManagement, False) Then
-						.TransWhereBase = " WHERE pc.enterprise_id = " & mcMisc.EnterpriseID
+						.TransWhereBase = " WHERE pc.enterprise_id = '" & mcMisc.EnterpriseID & "'"
 					Else
-						.TransWhereBase = " WHERE pc.practice_id = " & mcMisc.PracticeID
+						.TransWhereBase = " WHERE pc.practice_id = '" & mcMisc.PracticeID & "'"
 					End If
 					' Limits the list to one person's cases when msSearchPersonID is set.
 					If msSearchPersonID <> vbNullString Then
@@ -1437,7 +1437,7 @@ Partial Friend Class frmSearchAddRemove
 					' users always pass. 2147483647 is Int32.MaxValue and lifts the limit when
 					' inactive_user_days_ind is not 'Y'. For example, with the limit at 90 days, a
 					' user last seen 100 days ago is excluded and one seen 89 days ago is kept.
-					.TransWhereBase = "where um.user_id = ugx.user_id and ugx.group_id = sg.group_id and sg.practice_id = " & mcMisc.PracticeID & "and um.delete_ind <> 'Y' and coalesce(DATEDIFF(d,um.last_logon_date, GETDATE()), 0) < case when si.inactive_user_days_ind = 'Y' then si.inactive_user_days else 2147483647 end "
+					.TransWhereBase = "where um.user_id = ugx.user_id and ugx.group_id = sg.group_id and sg.practice_id = '" & mcMisc.PracticeID & "' and um.delete_ind <> 'Y' and coalesce(DATEDIFF(d,um.last_logon_date, GETDATE()), 0) < case when si.inactive_user_days_ind = 'Y' then si.inactive_user_days else 2147483647 end "
 
 					.TransMaxRecords = 50
 					.SearchColumn = 1
@@ -1812,7 +1812,7 @@ Partial Friend Class frmSearchAddRemove
 					.TransColumns = " service_item_id, cpt4_code_id, description , service_item_mstr.service_item_lib_id"
 					' eff_date and exp_date are compared as text with a YYYYMMDD value, which
 					' orders like a date only while the stored values use that same format.
-					.TransWhereBase = "WHERE (service_item_mstr.delete_ind IS NULL OR service_item_mstr.delete_ind <> 'Y' and service_item_mstr.eff_date <= '" & mcODBC.DBGetDateTime("YYYYMMDD") & "' and service_item_mstr.exp_date >= '" & mcODBC.DBGetDateTime("YYYYMMDD") & "') and (pm.practice_id = '" & mcMisc.PracticeID & "' and pm.service_item_lib_id = service_item_mstr.service_item_lib_id )"
+					.TransWhereBase = "WHERE ((service_item_mstr.delete_ind IS NULL OR service_item_mstr.delete_ind <> 'Y') and service_item_mstr.eff_date <= '" & mcODBC.DBGetDateTime("YYYYMMDD") & "' and service_item_mstr.exp_date >= '" & mcODBC.DBGetDateTime("YYYYMMDD") & "') and (pm.practice_id = '" & mcMisc.PracticeID & "' and pm.service_item_lib_id = service_item_mstr.service_item_lib_id )"
 					.TransMaxRecords = 50
 					.SearchColumn = 0
 					.Go()
@@ -1826,7 +1826,7 @@ Partial Friend Class frmSearchAddRemove
 				With mcSearch
 					.TransTables = "service_item_mstr, practice_misc pm"
 					.TransColumns = "service_item_id, description, pm.service_item_lib_id"
-					.TransWhereBase = "WHERE (service_item_mstr.delete_ind IS NULL OR service_item_mstr.delete_ind <> 'Y' and service_item_mstr.eff_date <= '" & strTodayDate & "' and service_item_mstr.exp_date >= '" & strTodayDate & "') and (pm.practice_id = '" & mcMisc.PracticeID & "' and pm.service_item_lib_id = service_item_mstr.service_item_lib_id )"
+					.TransWhereBase = "WHERE ((service_item_mstr.delete_ind IS NULL OR service_item_mstr.delete_ind <> 'Y') and service_item_mstr.eff_date <= '" & strTodayDate & "' and service_item_mstr.exp_date >= '" & strTodayDate & "') and (pm.practice_id = '" & mcMisc.PracticeID & "' and pm.service_item_lib_id = service_item_mstr.service_item_lib_id )"
 					.TransMaxRecords = 50
 					.SearchColumn = 0
 					.Go()
