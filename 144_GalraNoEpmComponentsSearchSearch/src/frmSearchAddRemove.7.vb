@@ -89,6 +89,8 @@ Partial Friend Class frmSearchAddRemove
 
 
 #Region "Initialization"
+    Private Declare Function DestroyIconHandle Lib "user32" Alias "DestroyIcon" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub InitForm()
         ' Must run before SetFormDefaults, as the note says.
         SetTabOrder() 'needed to set cmdOK and cmdCancel's tabstop false
@@ -163,7 +165,9 @@ Partial Friend Class frmSearchAddRemove
 
         ' Needs imgDiag to hold a Bitmap, so SetupImage(imgDiag, ...) must run first. CType
         ' fails if the image is not a Bitmap.
-        Icon = Icon.FromHandle(CType(imgDiag.Image, Bitmap).GetHicon())
+        Dim lhIcon As IntPtr = CType(imgDiag.Image, Bitmap).GetHicon()
+        Icon = CType(Icon.FromHandle(lhIcon).Clone(), Icon)
+        DestroyIconHandle(lhIcon)
         Text = msCaption
     End Sub
     ''' <summary>
@@ -233,11 +237,11 @@ Partial Friend Class frmSearchAddRemove
             optPracticeRelated.Text = "Practice Access"
             optPracticeRelated.Visible = True
             ' These are radio buttons, so checking one clears the others. With the preference
-            ' on, the default is All Items; with it off, the default is Def SIM Lib.
+            ' on, the default is Def SIM Lib; with it off, the default is All Items.
             If mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ServiceItemsSearchDefaultSimLibrary, False) Then
-                optListAll.Checked = True
-            Else
                 optByType.Checked = True
+            Else
+                optListAll.Checked = True
             End If
         End If
     End Sub
@@ -523,7 +527,7 @@ Partial Friend Class frmSearchAddRemove
                     If meMode = AddRemoveSearchMode.ngLinkedVaccines Then
                         If Not (TypeOf .CellPicture(liItemIndex, 0, Nothing) Is MITAREXListBox.MITAREXNullImage) Then
                             lstMembers.CellPicture(lstMembers.ListCount - 1, 0, Nothing) = imgHide
-                            lstMembers.CellText(lstMembers.ListCount - 1, 4) = Nothing
+                            lstMembers.CellText(lstMembers.ListCount - 1, 0) = Nothing
                             lstMembers.CellPictureAlign(lstMembers.ListCount - 1, 0, Nothing) = PictureHAlignments.Center
                         End If
 
