@@ -40,16 +40,16 @@ Public Class ZENREROCopyFile
     Private Declare Auto Function CopyFileEx Lib "kernel32.dll" Alias "CopyFileEx" ( _
               ByVal lpExistingFileName As String, _
               ByVal lpNewFileName As String, _
-              ByVal lpProgressRoutine As Integer, _
-              ByVal lpData As Long, ByVal lpBool As Long, _
-              ByVal dwCopyFlags As Long) As Integer
+              ByVal lpProgressRoutine As IntPtr, _
+              ByVal lpData As IntPtr, ByVal lpBool As IntPtr, _
+              ByVal dwCopyFlags As Integer) As Integer
 
     Private Declare Auto Function CopyFileEx Lib "kernel32.dll" Alias "CopyFileEx" ( _
               ByVal lpExistingFileName As String, _
               ByVal lpNewFileName As String, _
               ByVal lpProgressRoutine As CopyProgressCallbackDelegate, _
-              ByVal lpData As Long, ByVal lpBool As Long, _
-              ByVal dwCopyFlags As Long) As Integer
+              ByVal lpData As IntPtr, ByVal lpBool As IntPtr, _
+              ByVal dwCopyFlags As Integer) As Integer
 
     Private Declare Function SetFileAttributes Lib "kernel32" Alias "SetFileAttributesA" ( _
               ByVal lpFileName As String, _
@@ -57,10 +57,10 @@ Public Class ZENREROCopyFile
 
     ' Represents the method that handles copy progress events.
     Public Delegate Function CopyProgressCallbackDelegate( _
-                     ByVal cTotalFileSize As Decimal, _
-                     ByVal cTotalBytesTransferred As Decimal, _
-                     ByVal cStreamSize As Decimal, _
-                     ByVal cStreamBytesTransferred As Decimal, _
+                     ByVal cTotalFileSize As Long, _
+                     ByVal cTotalBytesTransferred As Long, _
+                     ByVal cStreamSize As Long, _
+                     ByVal cStreamBytesTransferred As Long, _
                      ByVal lStreamNumber As Int32, _
                      ByVal lCallbackReason As Int32, _
                      ByVal lSourceFile As Int32, _
@@ -106,10 +106,10 @@ Public Class ZENREROCopyFile
     ''' CopyFileEx calls this during the copy; the return value tells it whether to go on or stop.
     ''' </summary>
     Public Function CopyProgressCallback( _
-                     ByVal cTotalFileSize As Decimal, _
-                     ByVal cTotalBytesTransferred As Decimal, _
-                     ByVal cStreamSize As Decimal, _
-                     ByVal cStreamBytesTransferred As Decimal, _
+                     ByVal cTotalFileSize As Long, _
+                     ByVal cTotalBytesTransferred As Long, _
+                     ByVal cStreamSize As Long, _
+                     ByVal cStreamBytesTransferred As Long, _
                      ByVal lStreamNumber As Int32, _
                      ByVal lCallbackReason As Int32, _
                      ByVal lSourceFile As Int32, _
@@ -185,12 +185,12 @@ Public Class ZENREROCopyFile
             ' result is not checked.
             retVal2 = SetFileAttributes(sTargetFile, vbNormal)
             ' COPY_FILE_FAIL_IF_EXISTS is not passed, so an existing target is overwritten.
-            retVal = CopyFileEx(sSourceFile, sTargetFile, AddressOf CopyProgressCallback, 0, Me.mlCancelCopy, COPY_FILE_RESTARTABLE)
+            retVal = CopyFileEx(sSourceFile, sTargetFile, AddressOf CopyProgressCallback, IntPtr.Zero, New IntPtr(Me.mlCancelCopy), COPY_FILE_RESTARTABLE)
         Else
             Dim lRet As Integer '   no progress will be shown
             lRet = 0
             retVal2 = SetFileAttributes(sTargetFile, vbNormal)
-            retVal = CopyFileEx(sSourceFile, sTargetFile, 0, 0, Me.mlCancelCopy, COPY_FILE_RESTARTABLE)
+            retVal = CopyFileEx(sSourceFile, sTargetFile, IntPtr.Zero, IntPtr.Zero, New IntPtr(Me.mlCancelCopy), COPY_FILE_RESTARTABLE)
         End If
 
         ' Only a return of 1 counts as success. A failed copy is reported as Abort only when
