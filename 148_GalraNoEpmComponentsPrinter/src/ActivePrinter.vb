@@ -126,10 +126,10 @@ Public Class ActivePrinter
 
         On Error GoTo L1
 
-        ' With And, silent mode skips this check even when no printers are installed, and the
-        ' method goes on to open the dialog.
-        If (PrinterSettings.InstalledPrinters.Count < 1 And Not PrinterPreferences.Misc.SilentMode) Then
-            PrinterPreferences.Misc.ShowMessageBox("No printers are installed on this computer.", MsgBoxStyle.Information, "")
+        ' With no printers installed the method returns Abort; the message is shown only outside
+        ' silent mode.
+        If (PrinterSettings.InstalledPrinters.Count < 1) Then
+            If (Not PrinterPreferences.Misc.SilentMode) Then PrinterPreferences.Misc.ShowMessageBox("No printers are installed on this computer.", MsgBoxStyle.Information, "")
             Return DialogResult.Abort
         End If
 
@@ -289,7 +289,13 @@ L1:
         pq = pd.PrintQueue
 
         'Configuration preferences
-        pq.Name = _ActivePrintDocument.PrinterSettings.PrinterName
+        For Each q As PrintQueue In New LocalPrintServer().GetPrintQueues(New EnumeratedPrintQueueTypes() {EnumeratedPrintQueueTypes.Local, EnumeratedPrintQueueTypes.Connections})
+            If (String.Equals(q.FullName, _ActivePrintDocument.PrinterSettings.PrinterName, StringComparison.OrdinalIgnoreCase)) Then
+                pd.PrintQueue = q
+                Exit For
+            End If
+        Next
+        pq = pd.PrintQueue
         ' The ticket is filled from the active document so it matches the job about to be sent.
         pt = pd.PrintQueue.DefaultPrintTicket
         With pt
