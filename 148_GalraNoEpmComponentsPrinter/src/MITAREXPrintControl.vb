@@ -749,7 +749,6 @@ Partial Public Class MITAREXPrintControl
             miMarginTop = CInt(value * HUNDREDTH_TO_PIXEL)
             mMargins.Top = miMarginTop
             pprev.Document.DefaultPageSettings.Margins.Top = CInt(value * HUNDREDTH_TO_PIXEL)
-            pprev.Document.DefaultPageSettings.Margins.Bottom = CInt(value * HUNDREDTH_TO_PIXEL)
             miMarginBottom = CInt(mrectPage.Bottom * HUNDREDTH_TO_PIXEL) - miMarginTop
             mMargins.Bottom = miMarginBottom
 
@@ -1000,7 +999,7 @@ Partial Public Class MITAREXPrintControl
                 End If
             End If
 
-            If value.IndexOf(ControlChars.NullChar) >= 0 Then
+            If value IsNot Nothing AndAlso value.IndexOf(ControlChars.NullChar) >= 0 Then
                 value = value.Substring(0, value.IndexOf(ControlChars.NullChar))
             End If
 
@@ -1710,11 +1709,12 @@ NextCol:
                 ElseIf TypeOf lgHdr Is PrintLine Then
                     mPrntLine = CType(lgHdr, PrintLine)
                     With mPrntLine
-                        Dim sKwiktag As New Pen(.PenColor, .PenWidth)
+                        Using sKwiktag As New Pen(.PenColor, .PenWidth)
                         If .PenStyle = 2 Then 'dashed line
                             sKwiktag.DashStyle = Drawing2D.DashStyle.Dash
                         End If
                         oGraphic.DrawLine(sKwiktag, ((.StartX - lColIndex) * sngZoom) * sngDevZoom, ((.StartY - lRowIndex) * sngZoom) * sngDevZoom, ((.EndX - lColIndex) * sngZoom) * sngDevZoom, ((.EndY - lRowIndex) * sngZoom) * sngDevZoom)
+                        End Using
                     End With
                 ElseIf TypeOf lgHdr Is PrintRect Then
                     mPrntRect = CType(lgHdr, PrintRect)
@@ -1722,8 +1722,10 @@ NextCol:
                                 , CInt(((mPrntRect.rect.Top - lRowIndex) * sngZoom) * sngDevZoom), CInt((mPrntRect.rect.Width * sngZoom) * sngDevZoom) _
                                 , CInt((mPrntRect.rect.Height * sngZoom) * sngDevZoom))
                     With mPrntRect
-                        oGraphic.FillRectangle(New SolidBrush(.BrushColor), rtRect)
-                        oGraphic.DrawRectangle(New Drawing.Pen(.PenColor, .PenWidth), rtRect)
+                        Using sBrush As New SolidBrush(.BrushColor), sPen As New Drawing.Pen(.PenColor, .PenWidth)
+                            oGraphic.FillRectangle(sBrush, rtRect)
+                            oGraphic.DrawRectangle(sPen, rtRect)
+                        End Using
                     End With
                 ElseIf TypeOf lgHdr Is PrintImage Then
                     mPrntPhoto = CType(lgHdr, PrintImage)
@@ -2196,10 +2198,11 @@ NextCol:
 
     Public Sub LoadDoc(ByVal sFileName As String)
         '=================================================================
-        Dim FS As System.IO.FileStream = System.IO.File.Open(sFileName, System.IO.FileMode.Open)
-        Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-        malPages = CType(formatter.Deserialize(FS), List(Of ArrayList))
-        FS.Close()
+        Using FS As System.IO.FileStream = System.IO.File.Open(sFileName, System.IO.FileMode.Open)
+            Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            malPages = CType(formatter.Deserialize(FS), List(Of ArrayList))
+            FS.Close()
+        End Using
         EndDoc()
     End Sub
     Public Sub OnBeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
