@@ -823,6 +823,7 @@ Init_Err:
             ' Only a result of -1 sets PrinterDeleted. Any other result leaves it as it was.
             If iError = -1 Then
                 mbPrinterDeleted = True
+                mbPrinterDirty = True
                 ' Force the reload of the printing prefs
                 mbPrintingPrefsLoaded = False
             End If
@@ -913,7 +914,7 @@ DeletePrinterPreference_Err:
                 ' The record's Dirty flag is set so SavePrintingPreferences writes it. NewPref
                 ' keeps its value, so a record loaded from the database is updated rather than
                 ' inserted.
-                If bFoundxml = True Then
+                If bFoundxml = True And mDocPath.ChildNodes(1).InnerText = msSpecificDocumentId And (mDocPath.ChildNodes(10).InnerText = msPreferenceType) Then
                     For Each fieldNode In mDocPath.ChildNodes
                         sTmp = fieldNode.Name
                         If sTmp = "Dirty" Then
@@ -1078,6 +1079,7 @@ UpdatePrinterPreferences_Err:
         Dim iDocTypeId As Int16
         Dim sNewPref As String = String.Empty
         Dim sSpecificDocumentId As String = String.Empty
+        Dim sPreferenceType As String = String.Empty
         Dim sTmp As String = String.Empty
         Dim mXml As New XmlDocument
         Dim mDirtyFlagNodes As XmlNodeList
@@ -1132,6 +1134,8 @@ UpdatePrinterPreferences_Err:
                             iDocTypeId = CShort(mFieldNode.InnerText)
                         ElseIf sTmp = "SpecificDocumentId" Then
                             sSpecificDocumentId = mFieldNode.InnerText
+                        ElseIf sTmp = "PreferenceType" Then
+                            sPreferenceType = mFieldNode.InnerText
                         End If
 
                     Next
@@ -1159,12 +1163,12 @@ UpdatePrinterPreferences_Err:
                             .Table = "printer_preference_detail"
                             .Where = " where doc_type_id='" & iDocTypeId & "' and enterprise_id='" & SqlText(mcMisc.EnterpriseID) & _
                                      "' and practice_id='" & SqlText(mcMisc.PracticeID) & "' and specific_document_id='" & SqlText(sSpecificDocumentId) & _
-                                     "' and preference_type='" & SqlText(msPreferenceType) & "'"
+                                     "' and preference_type='" & SqlText(sPreferenceType) & "'"
 
                             .VarColumns = "printer_name,paper_size,orientation,paper_source,number_of_copies,user_id,station_id "
                             ' User preferences are narrowed to this station and user. Practice
                             ' preferences match every row of the practice for the document.
-                            If msPreferenceType = "U" Then
+                            If sPreferenceType = "U" Then
                                 .Where = .Where & " and station_id='" & SqlText(sStationId) & "'" & _
                                                   " and user_id=" & mcMisc.User
                             End If
@@ -1194,7 +1198,7 @@ UpdatePrinterPreferences_Err:
                                 .Vars(1) = iDocTypeId
                                 .Vars(2) = mcMisc.EnterpriseID
                                 .Vars(3) = mcMisc.PracticeID
-                                .Vars(4) = msPreferenceType
+                                .Vars(4) = sPreferenceType
                                 .Vars(5) = sPrinterName
                                 .Vars(6) = CStr(iPaperSize)
                                 .Vars(7) = sOrientation
@@ -1222,9 +1226,9 @@ UpdatePrinterPreferences_Err:
                             .Table = "printer_preference_detail"
                             .Where = " where doc_type_id='" & iDocTypeId & "' and enterprise_id='" & SqlText(mcMisc.EnterpriseID) & _
                                      "' and practice_id='" & SqlText(mcMisc.PracticeID) & "' and specific_document_id='" & SqlText(sSpecificDocumentId) & _
-                                     "' and preference_type='" & SqlText(msPreferenceType) & "'"
+                                     "' and preference_type='" & SqlText(sPreferenceType) & "'"
                             .VarColumns = "printer_name,paper_size,orientation,paper_source,number_of_copies,user_id,station_id "
-                            If msPreferenceType = "U" Then
+                            If sPreferenceType = "U" Then
                                 .Where = .Where & " and station_id='" & SqlText(sStationId) & "'" & _
                                                   " and user_id = " & mcMisc.User
                             End If
@@ -1292,6 +1296,9 @@ SavePrintingPreferences_Err:
         On Error GoTo ShowPrinter_Err
         ' Pick the correct value from the default printer
         iOrientation = PrinterOrientation
+        iPaperBin = PaperSource
+        iNumCopies = PrinterCopies
+        iPaperSize = PaperSize
 
         ' Indicate that the dialog is cancelled unless the user confirms it
         mbCancelled = True
@@ -1465,7 +1472,7 @@ ShowPrinter_Err:
                 .Where = .Where & " pd.preference_type='P'"
             ElseIf sType = "U" Then
                 .Where = .Where & " pd.station_id='" & SqlText(sStationId) & "'" & _
-                                  " and pd.user_id=" & mcMisc.User & " and pd.preference_type='U'"
+                                  " and pd.user_id=" & CLng(sUserId) & " and pd.preference_type='U'"
             End If
         End With
 
@@ -1543,11 +1550,11 @@ ShowPrinter_Err:
                 End If
             Next
         Else
-            ' When there are no rows, a default record is built from the installed printer whose
+            ' When the user query returns no rows, a default record is built from the installed printer whose
             ' name equals PrinterName. It gets DocTypeId 0, the standard document id and type U.
             ' It is marked dirty and new so the next save inserts it. Nothing is added when no
             ' installed printer has that name.
-            If bNeedToSave Then
+            If bNeedToSave And sType = "U" Then
                 For Each oInstalledPrinter In Printers
                     If oInstalledPrinter.DeviceName = PrinterName Then
 
