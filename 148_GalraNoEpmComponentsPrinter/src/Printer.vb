@@ -24,7 +24,7 @@ Public Class Printer
         moDoc = New PrintDocument
         AddHandler moDoc.PrintPage, AddressOf pd_PrintPage
         moDoc.PrinterSettings = moSettings
-        moPageSettings = moSettings.DefaultPageSettings
+        moPageSettings = moDoc.DefaultPageSettings
         moPrintController = moDoc.PrintController
         ' With no name set, this leaves the settings on the default printer and records its name,
         ' so the later CheckLoaded comparison matches.
@@ -113,6 +113,12 @@ Public Class Printer
             Try
                 pct.RawKind = Value
                 CheckLoaded()
+                For Each ps As System.Drawing.Printing.PaperSize In moSettings.PaperSizes
+                    If ps.RawKind = Value Then
+                        pct = ps
+                        Exit For
+                    End If
+                Next
                 moPageSettings.PaperSize = pct
             Catch ex As Exception
             Finally
@@ -185,7 +191,7 @@ Public Class Printer
     End Sub
     Public Sub Print()
         CheckLoaded()
-        moDoc.Print()
+        If Not mimg Is Nothing Then moDoc.Print()
     End Sub
     ''' <summary>
     ''' A copy is stored because pd_PrintPage replaces mimg as pages are used.
@@ -203,7 +209,8 @@ Public Class Printer
         Dim bTmp As New Bitmap(CInt(dWidth), CInt(dHeight))
         Dim g As Graphics = Graphics.FromImage(bTmp)
         Dim rDist As New Rectangle(0, 0, CInt(dWidth), CInt(dHeight))
-        g.DrawImage(img, rDist, iLeft, iTop, img.Width, img.Height, GraphicsUnit.Pixel)
+        g.DrawImage(img, rDist, iLeft, iTop, rDist.Width, rDist.Height, GraphicsUnit.Pixel)
+        g.Dispose()
         mimg = bTmp
         moDoc.Print()
     End Sub
@@ -217,8 +224,9 @@ Public Class Printer
         Dim bPrint As New Bitmap(rImg.Width, ev.MarginBounds.Height)
         Dim g2 As Graphics = Graphics.FromImage(bPrint)
         Dim iRemainder As Integer
-        g2.DrawImage(mimg, 0, 0, ev.MarginBounds.Width, ev.MarginBounds.Height)
+        g2.DrawImage(mimg, 0, 0, mimg.Width, mimg.Height)
         ev.Graphics.DrawImage(bPrint, 0, 0, ev.MarginBounds.Width, ev.MarginBounds.Height)
+        g2.Dispose()
         iRemainder = mimg.Height - bPrint.Height
         'Make an image for the remainder.
 
@@ -226,12 +234,16 @@ Public Class Printer
         If iRemainder > 0 Then
             bRemain = New Bitmap(mimg.Width, mimg.Height - bPrint.Height)
             g2 = Graphics.FromImage(bRemain)
-            g2.DrawImage(mimg, 0, bPrint.Height, mimg.Width, mimg.Height - bRemain.Height)
+            g2.DrawImage(mimg, 0, -bPrint.Height, mimg.Width, mimg.Height)
+            g2.Dispose()
+            mimg.Dispose()
             mimg = bRemain
         Else
             ' Once mimg is Nothing, another Print needs a new PaintPicture.
+            mimg.Dispose()
             mimg = Nothing
         End If
+        bPrint.Dispose()
 
         If Not mimg Is Nothing Then
             ev.HasMorePages = True
