@@ -113,8 +113,8 @@ Public Class NGEPMCHIOtherProc
 	End Property
 	
 	''' <summary>
-	''' Entries 2 to 12 map only the health-care and international qualifiers. The ICD-10 value
-	''' is accepted here but reads back through HI0201 as an empty qualifier.
+	''' Entries 2 to 12 read back all three qualifiers. Their HIn01 setters accept only the
+	''' health-care and international codes.
 	''' </summary>
 	Public Property QualCode2() As NGEPMCHISegments.HIPrincipalProcQualCode
 		Get
@@ -627,8 +627,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI0201"
 	''' <summary>
-	''' Unlike HI0101, only two qualifiers map here. An ICD-10 value in QualCode2 reads as
-	''' empty.
+	''' Reads map the same three qualifiers as HI0101.
 	''' </summary>
 	Private Property I_HI0201() As String Implements _NGEPMIHISegment.HI0201
 		Get
@@ -637,6 +636,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI0201 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI0201 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI0201 = "BBQ"
 				Case Else
 					I_HI0201 = vbNullString
 			End Select
@@ -704,7 +705,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI0301"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201. An ICD-10 value reads back as empty.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI0301() As String Implements _NGEPMIHISegment.HI0301
 		Get
@@ -713,6 +714,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI0301 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI0301 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI0301 = "BBQ"
 				Case Else
 					I_HI0301 = vbNullString
 			End Select
@@ -777,7 +780,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI0401"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI0401() As String Implements _NGEPMIHISegment.HI0401
 		Get
@@ -786,6 +789,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI0401 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI0401 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI0401 = "BBQ"
 				Case Else
 					I_HI0401 = vbNullString
 			End Select
@@ -849,7 +854,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI0501"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI0501() As String Implements _NGEPMIHISegment.HI0501
 		Get
@@ -858,6 +863,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI0501 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI0501 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI0501 = "BBQ"
 				Case Else
 					I_HI0501 = vbNullString
 			End Select
@@ -921,7 +928,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI0601"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI0601() As String Implements _NGEPMIHISegment.HI0601
 		Get
@@ -930,6 +937,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI0601 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI0601 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI0601 = "BBQ"
 				Case Else
 					I_HI0601 = vbNullString
 			End Select
@@ -993,7 +1002,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI0701"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI0701() As String Implements _NGEPMIHISegment.HI0701
 		Get
@@ -1002,6 +1011,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI0701 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI0701 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI0701 = "BBQ"
 				Case Else
 					I_HI0701 = vbNullString
 			End Select
@@ -1065,7 +1076,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI0801"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI0801() As String Implements _NGEPMIHISegment.HI0801
 		Get
@@ -1074,6 +1085,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI0801 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI0801 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI0801 = "BBQ"
 				Case Else
 					I_HI0801 = vbNullString
 			End Select
@@ -1137,7 +1150,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI0901"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI0901() As String Implements _NGEPMIHISegment.HI0901
 		Get
@@ -1146,6 +1159,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI0901 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI0901 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI0901 = "BBQ"
 				Case Else
 					I_HI0901 = vbNullString
 			End Select
@@ -1209,7 +1224,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI1001"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI1001() As String Implements _NGEPMIHISegment.HI1001
 		Get
@@ -1218,6 +1233,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI1001 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI1001 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI1001 = "BBQ"
 				Case Else
 					I_HI1001 = vbNullString
 			End Select
@@ -1281,7 +1298,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI1101"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI1101() As String Implements _NGEPMIHISegment.HI1101
 		Get
@@ -1290,6 +1307,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI1101 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI1101 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI1101 = "BBQ"
 				Case Else
 					I_HI1101 = vbNullString
 			End Select
@@ -1353,7 +1372,7 @@ Public Class NGEPMCHIOtherProc
 	
 #Region "Implements NGEPMIHISegment_HI1201"
 	''' <summary>
-	''' Uses the same two-code mapping as HI0201.
+	''' Uses the same mapping as HI0201.
 	''' </summary>
 	Private Property I_HI1201() As String Implements _NGEPMIHISegment.HI1201
 		Get
@@ -1362,6 +1381,8 @@ Public Class NGEPMCHIOtherProc
 					I_HI1201 = "BO"
 				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeInternational
 					I_HI1201 = "BQ"
+				Case NGEPMCHISegments.HIPrincipalProcQualCode.mmHIPrincipalProcQualCodeHeathCareICD10
+					I_HI1201 = "BBQ"
 				Case Else
 					I_HI1201 = vbNullString
 			End Select
