@@ -34,10 +34,10 @@ Friend Module modHISegment
 		ReDim aryEmpty(20)
 		aryLines = sLineItem.Split(sFieldDelimiter)
 		If (Not aryLines.Equals(aryEmpty)) Then
-			' The first composite starts the output with a field delimiter. Each later
-			' composite is appended after its own delimiter, so the composites stay in
-			' positional order.
-			sLineReturn = sFieldDelimiter & sLineItem
+			' The first composite starts the output; its field delimiter is added once the
+			' composites are assembled. Each later composite is appended after its own
+			' delimiter, so the composites stay in positional order.
+			sLineReturn = sLineItem
 		End If
 		sLineItem = theHISegment.HI0201
 		sLineItem = sLineItem & sSubFieldDelimiter & theHISegment.HI0202
