@@ -349,6 +349,7 @@ Public Class MITAREXZipCode
         Dim vCurrentItem As Object
         Dim vBlankCurrentItem As Object
         Dim bShowForm As Boolean = False
+        Dim bRegistered As Boolean = False
 
         'processing until returns
         mbProcessing = True
@@ -418,6 +419,7 @@ Public Class MITAREXZipCode
             Else
                 'register the class
                 mcPlaybook.MMRegObject(Me)
+                bRegistered = True
 
                 ' Reached only when delete_ind is not N and the country is not USA (nor blank with
                 ' a USA default for an unchanged, linked code). This includes a code with no
@@ -474,6 +476,7 @@ Public Class MITAREXZipCode
                 bShowForm = True
 
                 'kill this registered object
+                bRegistered = False
                 mcPlaybook.MMUnRegMe()
 
             End If
@@ -537,6 +540,11 @@ Public Class MITAREXZipCode
         ' Runs on every exit from the Try, including Exit Try and a caught exception, so the focus
         ' handlers always work again afterwards.
         mbProcessing = False
+
+        'unregister the playbook object if it is still registered
+        If bRegistered Then
+            mcPlaybook.MMUnRegMe()
+        End If
 
         ProcessZip = bProcessed
 
