@@ -12,6 +12,8 @@ Friend Class frmZipCode
 	Private mcEventSettings As MITAREXEventSettings
 	Private mcPlaybook As MITAREXPlayBook
 	
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+	
 	Private msAliasValue As String = String.Empty 
 	Private msKey As String = String.Empty 
 	
@@ -166,9 +168,9 @@ Friend Class frmZipCode
 	
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 		msStatus = CStr(QBCalls.mmWRCancel)
-		' If Cancel then reset the key to an empty string.
-		msAliasValue = String.Empty 
 		Close()
+		' If Cancel closed a form with no pending edits then reset the key to an empty string.
+		If Not mbDirty Then msAliasValue = String.Empty
 	End Sub
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
@@ -256,7 +258,11 @@ Friend Class frmZipCode
         MITAREXImages.SetupCommandButton(cmdOK, "")
 		
 		' Must follow SetupImage, because it reads imgDiag.Image as a Bitmap.
-		Me.Icon = System.Drawing.Icon.FromHandle((CType(imgDiag.Image, Bitmap)).GetHicon)
+		Dim hIcon As IntPtr = (CType(imgDiag.Image, Bitmap)).GetHicon
+		Using oIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+			Me.Icon = CType(oIcon.Clone(), System.Drawing.Icon)
+		End Using
+		DestroyIcon(hIcon)
 		
 		' Set before LOAD and SELECT fill the controls, so the change handlers skip enabling OK
 		' and setting the hide flag.
