@@ -98,7 +98,7 @@ Public Class MITAREXStringBuilder
             sLastWord1 = Left(sLastWord, Len(sLastWord) - Len(masStrings(i)))
             If Len(sLastWord) > iStartIndex Then
                 sFirstPartOfWord = Left(masStrings(i), iStartIndex - (Len(sLastWord1)))
-                sLastPartOfWord = Right(masStrings(i), iStartIndex - iLength)
+                sLastPartOfWord = Mid(masStrings(i), Len(sFirstPartOfWord) + iLength + 1)
                 masStrings(i) = sFirstPartOfWord & sLastPartOfWord
                 Exit For
             End If
