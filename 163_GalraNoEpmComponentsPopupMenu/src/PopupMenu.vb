@@ -305,9 +305,12 @@ Public Class MITAREXPopupMenuList
         End If
         mmnuPopup.X = X
         mmnuPopup.Y = Y
-        mmnuPopup.ShowPopup()
-        PopupMenu = CType(mmnuPopup.MenuChoice, Short)
-        mbPopup = False
+        Try
+            mmnuPopup.ShowPopup()
+            PopupMenu = CType(mmnuPopup.MenuChoice, Short)
+        Finally
+            mbPopup = False
+        End Try
     End Function
 
     ''' <summary>
