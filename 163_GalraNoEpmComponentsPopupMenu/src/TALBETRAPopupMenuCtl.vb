@@ -31,6 +31,8 @@ Public Class TALBETRAPopupMenuCtl
     End Property
 
     Public Sub ShowPopup()
+        miMenuChoice = -1
+        msMenuText = String.Empty
         ' Reset the wait cursor so the pointer is usable over the menu.
         If System.Windows.Forms.Cursor.Current = Cursors.WaitCursor Then
             System.Windows.Forms.Cursor.Current = Cursors.Default
