@@ -40,8 +40,8 @@ Public Class NGCTCP
     ''' &amp;H101 requests version 1.1. Major is the low byte (1) and minor is the high byte (1).
     ''' </summary>
     Public Const WS_VERSION_REQD As Integer = &H101
-    Public Const WS_VERSION_MAJOR As Integer = WS_VERSION_REQD \ &H100 And &HFF
-    Public Const WS_VERSION_MINOR As Integer = WS_VERSION_REQD And &HFF
+    Public Const WS_VERSION_MAJOR As Integer = WS_VERSION_REQD And &HFF
+    Public Const WS_VERSION_MINOR As Integer = WS_VERSION_REQD \ &H100 And &HFF
     Public Const MIN_SOCKETS_REQD As Integer = 1
     Public Const SOCKET_ERROR As Integer = -1
     Public Declare Function gethostname Lib "wsock32" Alias "gethostname" (ByVal szHost As String, ByVal dwHostLen As Integer) As Integer
