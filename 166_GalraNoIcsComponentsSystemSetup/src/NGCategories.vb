@@ -284,7 +284,7 @@ Public Class ZENREROCategories
                 End If
 
                 .Where = .Where & ") "
-                .OrderBy = "ORDER BY vc.cat_desc"
+                .OrderBy = "ORDER BY vc.cat_id"
 
             End With
             iRet = mcMisc.Process(mcODBC.DBLoadArray(oTrans, sVals, iRows, iCols))
