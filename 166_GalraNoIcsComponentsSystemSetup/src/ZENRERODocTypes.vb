@@ -272,12 +272,12 @@ Public Class ZENRERODocType
     End Property
 
     ''' <summary>
-    ''' Create, View, Update, Delete and Access all grant on any nonzero mask, including the -1 that
-    ''' BuildDocTypes stores in admin mode.
+    ''' Create, Update and Delete grant when their bit is set; View and Access grant on any nonzero
+    ''' mask. The -1 that BuildDocTypes stores in admin mode grants all of them.
     ''' </summary>
     Public ReadOnly Property Create() As Boolean
         Get
-            If miPermValue <> 0 Then
+            If (miPermValue And SecurityValues.mbCreate) <> 0 Then
                 Create = True
             Else
                 Create = False
@@ -297,7 +297,7 @@ Public Class ZENRERODocType
 
     Public ReadOnly Property Update() As Boolean
         Get
-            If miPermValue <> 0 Then
+            If (miPermValue And SecurityValues.mbUpdate) <> 0 Then
                 Update = True
             Else
                 Update = False
@@ -307,7 +307,7 @@ Public Class ZENRERODocType
 
     Public ReadOnly Property [Delete]() As Boolean
         Get
-            If miPermValue <> 0 Then
+            If (miPermValue And SecurityValues.mbDelete) <> 0 Then
                 Delete = True
             Else
                 Delete = False
@@ -316,11 +316,11 @@ Public Class ZENRERODocType
     End Property
 
     ''' <summary>
-    ''' True for every mask except exactly 15. Both 0 and -1 give True.
+    ''' True when the mask has the print bit. -1 gives True and 0 gives False.
     ''' </summary>
     Public ReadOnly Property AllowPrint() As Boolean
         Get
-            If miPermValue <> 15 Then
+            If (miPermValue And SecurityValues.mbAllowPrint) <> 0 Then
                 AllowPrint = True
             Else
                 AllowPrint = False
@@ -376,13 +376,13 @@ Public Class ZENRERODocType
     End Sub
 
     ''' <summary>
-    ''' Iterates moFields directly, so Fields must have been read or assigned before this is used.
+    ''' Iterates Fields, which loads the index fields on first use.
     ''' True if any field has EMRUpdate set.
     ''' </summary>
     Public ReadOnly Property EMRUpdate() As Boolean
         Get
             Dim bValue As Boolean = False
-            For Each oField As ZENREROField In moFields
+            For Each oField As ZENREROField In Fields
                 If oField.EMRUpdate Then
                     bValue = True
                 End If
@@ -416,7 +416,7 @@ Public Class ZENRERODocType
     Public ReadOnly Property EMRUpdateFieldID() As String
         Get
             Dim sValue As String = String.Empty
-            For Each oField As ZENREROField In moFields
+            For Each oField As ZENREROField In Fields
                 If oField.EMRUpdate Then
                     sValue = oField.GUID
                 End If
@@ -713,6 +713,7 @@ Public Class ZENRERODocTypes
             oType = Nothing
             ' Turns a quoted 'NULL' literal into SQL NULL across the whole batch.
             sSQL = Replace(sSQL, "'NULL'", "NULL")
+            If Len(sSQL) = 0 Then Exit Sub
             ' Drops the final '|' so that Split yields no empty trailing statement.
             sSQL = Left(sSQL, Len(sSQL) - 1)
             astemp = Split(sSQL, "|")
