@@ -282,7 +282,7 @@ ErrBlock:
             vKey = sColKey
         End If
 
-        If KeyExists(sColKey) Then
+        If KeyExists(vKey) Then
             Item = CType(mcolFields.Item(vKey), ZENREROField)
         Else
             Item = Nothing
@@ -345,8 +345,7 @@ ErrBlock:
 
     ''' <summary>
     ''' Builds one ng_save_index_fields call per dirty field, joined with "|", and runs them all in
-    ''' a single DBExecManyTS batch. With no dirty field sSql stays empty, and Left is called with
-    ''' -1, which raises ArgumentException.
+    ''' a single DBExecManyTS batch. With no dirty field sSql stays empty and nothing is run.
     ''' </summary>
     Public Sub Save()
         Dim arrSql() As String
@@ -384,6 +383,8 @@ ErrBlock:
                 End With
             Next oField
             oField = Nothing
+
+            If sSql = String.Empty Then Return
 
             ' CheckNull_ writes NULL inside quotes, and this line removes the quotes. For example,
             ' '','NULL' becomes '',NULL.
