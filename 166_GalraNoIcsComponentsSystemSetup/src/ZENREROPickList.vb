@@ -69,9 +69,13 @@ Public Class ZENREROPickList
                     .SequenceNumber = CInt(laPickList(2, lCols))
                     .Desc = laPickList(3, lCols)
                 End With
-                ' The key is "COLKEY~" plus the description, compared without case. Two rows whose
-                ' descriptions differ only in case make Collection.Add raise an error.
-                Me.Add(oPickListItem)
+                ' The key is "COLKEY~" plus the description, compared without case. A row whose
+                ' description matches an earlier one except in case is added without a key.
+                If mcolPickListItems.Contains(oPickListItem.ColKey) Then
+                    mcolPickListItems.Add(oPickListItem)
+                Else
+                    Me.Add(oPickListItem)
+                End If
                 oPickListItem = Nothing
             Next
 
