@@ -134,6 +134,8 @@ Public Class ZENREROStorage
             Next
             oStorageLocation = Nothing
 
+            If Len(sSQL) = 0 Then Exit Sub
+
             ' A quoted 'NULL' becomes a bare SQL NULL.
             sSQL = Replace(sSQL, "'NULL'", "NULL")
             ' Drops the trailing "|" so Split yields no empty final statement.
