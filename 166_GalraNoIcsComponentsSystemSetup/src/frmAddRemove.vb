@@ -271,7 +271,7 @@ Private Sub tmrSearch_Tick(ByVal eventSender As System.Object, ByVal eventArgs A
 
 	iLen = Len(txtSearch.Text)
 	' The list reference is cleared when the form closes, so a late tick does nothing.
-	If Not IsNothing(mclstAvailable) Then
+	If Not IsNothing(mclstAvailable) AndAlso iLen > 0 Then
 		With mclstAvailable
 			'Clear out any selected items before searching
 			For iCtr = 0 To (.ListCount - 1)
