@@ -260,7 +260,7 @@ Friend Class frmSecurityGroups
                 If bAddLevel Then
                     ' The parent is the last key recorded one level up. When the level is
                     ' unchanged, iParent keeps its earlier value.
-                    iParent = CInt(m_htKeys(CStr(iLevel - 1)))
+                    iParent = If(iLevel = 0, -1, CInt(m_htKeys(CStr(iLevel - 1))))
                 End If
 
                 sKey = CStr(.AddTreeItem(sName, iParent, iLevel))
