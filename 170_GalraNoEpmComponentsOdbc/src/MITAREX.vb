@@ -131,13 +131,13 @@ Imports System.Data.Odbc
         ' wrapped in TO_DATE with a fixed mask, so it must already be in MM/DD/YYYY order with
         ' a 24-hour or AM/PM time to match.
         If (iParmFormat = TransTypeFormat.mmFormatOracleToDate24H) And (geDBMS = DBMSList.ngOracle) Then
-            cParm.ParmValue = "TO_DATE(" & FormatQuotesBase(sInput, TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH24:MI:SS')"
+            cParm.ParmValue = "TO_DATE(" & FormatQuotesBase(CheckSingleQuotes(sInput), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH24:MI:SS')"
         ElseIf (iParmFormat = TransTypeFormat.mmFormatOracleToDate12H) And (geDBMS = DBMSList.ngOracle) Then
-            cParm.ParmValue = "TO_DATE(" & FormatQuotesBase(sInput, TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH:MI:SSAM')"
+            cParm.ParmValue = "TO_DATE(" & FormatQuotesBase(CheckSingleQuotes(sInput), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH:MI:SSAM')"
         Else
             ' This path formats the raw input, checks single quotes, then applies the quoting
             ' for the same iParmFormat, in that order. The Oracle branches above skip
-            ' FormatBase and CheckSingleQuotes.
+            ' FormatBase.
             cParm.ParmValue = FormatQuotesBase(CheckSingleQuotes(FormatBase(sInput, iParmFormat, False)), iParmFormat)
         End If
         cParm.ParmFormat = iParmFormat
