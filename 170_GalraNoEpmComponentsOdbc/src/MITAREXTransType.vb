@@ -489,7 +489,10 @@ Option Explicit On
         msOrderBy = String.Empty
         msColNames = String.Empty
         msColWidths = String.Empty
+        msTimestamp = String.Empty
         msTimestamp2 = String.Empty
+        mbSetKey = False
+        miKeyColumn = 0
         meSignature = SignatureFormat.mmSigNone
         msVarColumns = String.Empty
         mlMaxRecords = 0
@@ -551,7 +554,10 @@ Option Explicit On
         msOrderBy = cTrans.OrderBy
         msColNames = cTrans.ColNames
         msColWidths = cTrans.ColWidths
+        msTimestamp = cTrans.Timestamp
         msTimestamp2 = cTrans.Timestamp2
+        mbSetKey = cTrans.SetKey
+        miKeyColumn = cTrans.KeyColumn
         meSignature = cTrans.Signature
         msVarColumns = cTrans.VarColumns
         mlMaxRecords = cTrans.MaxRecords
