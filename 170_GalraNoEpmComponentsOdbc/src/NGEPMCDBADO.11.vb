@@ -124,6 +124,7 @@ Partial Public Class NGEPMCDBADO
 
 					oCtrl.BulkUpdate = True
 					For iRow = 1 To lNumRows
+						sOutCol = String.Empty
 						For iCol = 1 To iNumCols
 							sOut = Trim(sUnitHolder(iCol, iRow))
 							' Tabs separate the list columns, so a tab inside a value would
@@ -135,7 +136,7 @@ Partial Public Class NGEPMCDBADO
 							If iCol >= 2 Then
 								sOutCol = sOutCol & vbTab & Trim(sOut)
 							Else
-								sOutCol = Trim(sOut)
+								sOutCol = sOutCol & Trim(sOut)
 							End If
 						Next iCol
 						If bExpand Then
