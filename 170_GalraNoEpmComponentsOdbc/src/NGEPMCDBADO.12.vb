@@ -173,7 +173,7 @@ Partial Public Class NGEPMCDBADO
                         If VB.UCase(sVal) = "Y" Then
                             oTrans(i).ForeColor = System.Drawing.Color.Blue
                         Else
-                            oTrans(i).ForeColor = Drawing.SystemColors.Control
+                            oTrans(i).ForeColor = Drawing.SystemColors.ControlText
                         End If
                     Else
                         ' A thousands digit of 1 clips the text to fit the label.

@@ -159,7 +159,7 @@ Partial Public Class NGEPMCDBODBCAPI
                             If UCase(sVal) = "Y" Then
                                 oTrans(nColCount).ForeColor = System.Drawing.Color.Blue
                             Else
-                                oTrans(nColCount).ForeColor = System.Drawing.SystemColors.Control
+                                oTrans(nColCount).ForeColor = System.Drawing.SystemColors.ControlText
                             End If
                         ElseIf cTrans.FormatCol(nColCount) \ 1000 = 1 Then
                             oTrans(nColCount).Text = mcMisc.ClipText(sVal, oTrans(nColCount))
