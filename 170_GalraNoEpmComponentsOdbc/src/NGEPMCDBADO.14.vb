@@ -421,7 +421,7 @@ Partial Public Class NGEPMCDBADO
 				' Delete the zero from our global temp table.
 				cTransTS(1).Sql = "delete from " & sTable & " where session_id = " & mlSessionID
 				iRetLog = mcMisc.Process(DBExecManyTS(cTransTS, False, False))
-				mbKeepSessionAlive = True
+				mbKeepSessionAlive = False
 				
 			End If
 			
@@ -474,6 +474,7 @@ Partial Public Class NGEPMCDBADO
 		
 		' Calls to DBTransMulti on this instance are serialised by this lock.
 		Threading.Monitor.Enter(mobjLock)
+		Try
 		
 		' Slots are numbered 1 to Count to match lCounter. Slots for unselected items stay
 		' Nothing.
@@ -545,7 +546,9 @@ Partial Public Class NGEPMCDBADO
 			Array.Clear(oParse, 0, oParse.Length)
 		End If
 		
+		Finally
 		Threading.Monitor.Exit(mobjLock)
+		End Try
 		
 		DBTransMulti = iReturn
 	End Function
