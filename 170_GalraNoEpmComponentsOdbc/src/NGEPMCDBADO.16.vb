@@ -75,6 +75,7 @@ Partial Public Class NGEPMCDBADO
 
 							If iReturn <> RETURN_GOOD Then Return iReturn
 
+							Try
 							If DbDataReaderRead() Then
 								gsBuff.Value = GetString(mDbReader, 1, iLenStr)
 								If iLenStr > 0 Then
@@ -93,7 +94,9 @@ Partial Public Class NGEPMCDBADO
 								End If
 							End If
 
+							Finally
 							iReturn = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBTransText")
+							End Try
 							msBuff = String.Empty
 							If sValue <> String.Empty Then
 								oTrans.Text = sValue
