@@ -414,6 +414,7 @@ Err_Renamed:
 				If abBinOut Is Nothing Then
 					icsFile = FreeFile()
 					FileOpen(icsFile, sFileName, OpenMode.Binary, OpenAccess.Write)
+					On Error GoTo Err_Close
 				End If
 
 				sBuff = New String(Chr(0), lBuffLen)
@@ -436,6 +437,7 @@ Err_Renamed:
 
 				If abBinOut Is Nothing Then
 					FilePut(icsFile, tempArray)
+					On Error GoTo 0
 					FileClose(CInt(icsFile))
 				Else
 					abBinOut = tempArray
@@ -446,6 +448,10 @@ Err_Renamed:
 		End Select
 
 		Return DBGetData
+Err_Close:
+		Dim exClose As Exception = Err.GetException()
+		FileClose(CInt(icsFile))
+		Throw exClose
 
 	End Function
 
