@@ -196,6 +196,7 @@ Partial Public Class NGEPMCDBADO
                             If macConstants(1).Hdbc = 0 And Not mbAltDSNFailed Then
                                 iRet = ConnectToAlternateDSN(Nothing)
                             End If
+                            On Error GoTo DBReadBinaryError
                             meConnectionID = ConnectionType.ngConnectionImages
                             With cImageTrans
                                 .Init()
@@ -211,6 +212,7 @@ Partial Public Class NGEPMCDBADO
                             ' This must be restored, or later queries on this object would still
                             ' run against the images connection.
                             meConnectionID = ConnectionType.ngConnectionPrimary
+                            On Error GoTo 0
                         Case ImageStorageType.ngImageStorageUNC
                             ' The cache path is worked out first because the UNC copy writes
                             ' straight into it.
@@ -310,9 +312,9 @@ Partial Public Class NGEPMCDBADO
 
 DBReadBinaryError:
 
-        ' Errors from the alternate-DSN select land here. meConnectionID is reset only when
-        ' meImageStorage is the alternate type.
-        If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then
+        ' Errors from the alternate-DSN select land here. meConnectionID is reset when
+        ' meImageStorage or the row's storage type is the alternate type.
+        If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Or nStorageType = ImageStorageType.ngImageStorageAlternateDSN Then
             meConnectionID = ConnectionType.ngConnectionPrimary
         End If
         cImageTrans = Nothing
