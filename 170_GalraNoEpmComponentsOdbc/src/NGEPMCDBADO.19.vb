@@ -122,7 +122,7 @@ Partial Public Class NGEPMCDBADO
 
 ErrorHandler:
        'Reset connection if using Alternate DSN
-       If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then
+       If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Or nImageStorageType = ImageStorageType.ngImageStorageAlternateDSN Then
            meConnectionID = ConnectionType.ngConnectionPrimary
        End If
        oTrans = Nothing
@@ -184,6 +184,7 @@ ErrorHandler:
      Dim sTempZipFile As String
      Dim nHstmt As Integer
      Dim sFileName As String
+     Dim bLocked As Boolean = False
 
      oComp = New GalraNo.Shared.Compression.ZENREROCompression
      sTempZipFile = String.Empty
@@ -316,8 +317,9 @@ ErrorHandler:
         ' checks below run.
         nReturnCode = -1 'reset this return code
 
-        ' Cleanup always calls Monitor.Exit, and the error handler ends in Cleanup.
+        ' Cleanup calls Monitor.Exit when the lock is held, and the error handler ends in Cleanup.
         System.Threading.Monitor.Enter(mobjLock) 'Image is in a database
+        bLocked = True
 
         Select Case meImageStorage
            Case ImageStorageType.ngImageStorageSameDSN, _
@@ -515,7 +517,13 @@ ErrorHandler:
      End If
 
 Cleanup: 'Step 5: Clean up
-     System.Threading.Monitor.Exit(mobjLock)
+     If bLocked Then
+        bLocked = False
+        System.Threading.Monitor.Exit(mobjLock)
+     End If
+     If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then
+        meConnectionID = ConnectionType.ngConnectionPrimary
+     End If
      DBMousePointer(False, Nothing)
      oComp = Nothing
      Erase av
