@@ -208,9 +208,10 @@ ERROR_DBCHECKCOMBOSELECTALLOPTIONS:
                     'need to set up a new RemoteDB object
                     Return moParent.RemoteDB.DBName
                 Catch ex As Exception
-                    ' On any remote failure the object switches to local mode and reinitialises
-                    ' the local environment. The value then comes from the local field, and later
-                    ' calls stay local until IsDistributed is set again.
+                    ' On a remote failure the exception is checked, then the object switches to
+                    ' local mode and reinitialises the local environment. The value then comes from
+                    ' the local field, and later calls stay local until IsDistributed is set again.
+                    Call CheckRemotingException(ex)
                     moParent.IsDistributed = False
                     moParent.DBInitEnvironment(Nothing, False)
                 End Try
