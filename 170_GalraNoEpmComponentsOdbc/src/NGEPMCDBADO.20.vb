@@ -74,6 +74,11 @@ Partial Public Class NGEPMCDBADO
 
         Next iParmCount
         On Error GoTo 0
+        If bNotExecuted Then
+            DBExecStoredProcedure = 0
+            cLocalProcedure = Nothing
+            Exit Function
+        End If
         Column = 0
         'CHECK FOR OUTPUT PARAMETERS
         For iParmCount = 0 To cProcedure.ParmCount() - 1
@@ -402,7 +407,11 @@ End Sub
     Public Function DBDropTempTableNoExec(sTableName As String) As String Implements INGEPMCDB.DBDropTempTableNoExec
         If moParent.IsDistributed AndAlso Not moParent.IsServerSide Then
             'HIT THE SERVER AND RUN THE REQUEST
-            moParent.RemoteDB.DBDropTempTableNoExec(sTableName)
+            DBDropTempTableNoExec = moParent.RemoteDB.DBDropTempTableNoExec(sTableName)
+            If malTempTables.Contains(sTableName) Then
+                malTempTables.Remove(sTableName)
+            End If
+            Exit Function
         End If
         Dim sSQL As String = String.Empty
         If DBMS = DBMSList.ngOracle Then
@@ -431,7 +440,7 @@ End Sub
         If moParent.IsDistributed AndAlso Not moParent.IsServerSide Then
             'HIT THE SERVER AND RUN THE REQUEST
             Try
-                Return moParent.RemoteDB.DBLoadArray(cTrans, asSQLData, iNumCols, lNumRows, abBinOut)
+                Return moParent.RemoteDB.LoadSPResultsArrayDS(cTrans, asSQLData, iNumCols, lNumRows, String.Empty)
             Catch ex As Exception
                 CheckRemotingException(ex)
 
