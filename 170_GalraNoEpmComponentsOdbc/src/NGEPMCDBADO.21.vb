@@ -150,12 +150,18 @@ Partial Public Class NGEPMCDBADO
         'Single thread to ensure we only load once
         System.Threading.Monitor.Enter(mobjLock)
 
-        macConstants(meConnectionID).Hstmt = 0
-        OpenConnection()
+        Try
+            macConstants(meConnectionID).Hstmt = 0
+            OpenConnection()
 
-        mDbCommand.CommandText = UCase(sProcedureName)
-        mDbCommand.CommandType = CommandType.StoredProcedure
-        SqlClient.SqlCommandBuilder.DeriveParameters(mDbCommand)
+            mDbCommand.CommandText = UCase(sProcedureName)
+            mDbCommand.CommandType = CommandType.StoredProcedure
+            SqlClient.SqlCommandBuilder.DeriveParameters(mDbCommand)
+        Catch
+            CloseConnection()
+            System.Threading.Monitor.Exit(mobjLock)
+            Throw
+        End Try
 
         If iRet <> -1 Then
             'no parms
@@ -315,6 +321,7 @@ LExit:
             Next
         End If
 
+        If Right(s, 1) <> "," Then bFound = False
         s = Left(s, Len(s) - 1) & ")"
 
         'Did we find a value?
@@ -373,17 +380,17 @@ LExit:
 
         sRows = Nothing
 
-        tTSTypes(0) = New MITAREXTransTSType
+        tTSTypes(1) = New MITAREXTransTSType
 
         If bTruncateTable Then
-            tTSTypes(0).Sql = "DELETE FROM " & sBatchInsertTable
+            tTSTypes(1).Sql = "DELETE FROM " & sBatchInsertTable
             DBBatchInsert = DBExecManyTS(tTSTypes, False, False)
         End If
 
         iInputFileNumber = FreeFile()
         FileOpen(iInputFileNumber, sBatchInsertFile, OpenMode.Input)
 
-        If Err().Number = 0 Then
+        If Err().Number = 0 AndAlso (Not bTruncateTable OrElse DBBatchInsert = -1) Then
             'Read the first record
             sRecord = LineInput(iInputFileNumber)
 
@@ -462,7 +469,7 @@ LExit:
 
             FileClose(iInputFileNumber)
 
-            If (DBBatchInsert = -1) Then
+            If (DBBatchInsert = -1) AndAlso bTruncateTable Then
                 With oTrans
                     .Init()
                     .Trans = "select"

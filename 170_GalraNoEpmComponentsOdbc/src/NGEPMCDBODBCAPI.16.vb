@@ -392,6 +392,7 @@ lbl_Exit:
 				Next iRowCount
 		End Select
 		
+		If Right(sList, 1) <> "," Then bGotOne = False
 		sList = Left(sList, Len(sList) - 1) & ")"
 		
 		If Not bGotOne Then
