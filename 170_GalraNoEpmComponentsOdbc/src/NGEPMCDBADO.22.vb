@@ -183,7 +183,7 @@ Err:
          ' value and the text "False" both skip the binary read.
          oGetPracPrefReturnValue = GetPref(CacheNameEnum.ngReportCache, ePref - 300, bFormatRaw, 300)
          '2007-02-01 Report Builder 7 Retrieve binary value from database instead of path to physical file
-         If Not oGetPracPrefReturnValue.ToString() = String.Empty And Not oGetPracPrefReturnValue.ToString().Equals("False") Then  'Empty String or False Strings
+         If oGetPracPrefReturnValue IsNot Nothing AndAlso (Not oGetPracPrefReturnValue.ToString() = String.Empty And Not oGetPracPrefReturnValue.ToString().Equals("False")) Then  'Empty String or False Strings
             ' Only for preference 1307 is the stored value treated as a path and replaced by
             ' the content DBReadBinary returns for it.
             If ePref = 1307 Then 'getting pref 1307 
@@ -741,7 +741,8 @@ Err:
                      iNumberOver = CInt(iFileSize Mod 10000)
                      If (iNumberOver = 0) And (iNumLoops = 0) Then
                         ReDim asBLOB(1)
-                        asBLOB(0) = CByte(String.Empty)
+                        asBLOB(0) = 0
+                        asMasterBLOB = New Byte() {}
                      ElseIf iNumberOver > 0 Then
                         ' The remainder is read first and the full blocks after it. Binary-mode
                         ' FileGet reads sequentially, and each chunk is appended at
@@ -762,7 +763,7 @@ Err:
                               ' The percentage is scaled to 99 so that 100 is reached only
                               ' after the last block. For a 25000-byte file, the first block
                               ' reports CInt(10000 * 99 / 25000) = 40.
-                              mcFloatingStatus.FloatingStatus(CInt((iLoop3 * 10000 * 99) / iFileSize), iLoop3 * 10000)
+                              mcFloatingStatus.FloatingStatus(CInt((CLng(iLoop3) * 10000 * 99) / iFileSize), iLoop3 * 10000)
                            End If
                         End If
                         FileGet(iFileNum, asBLOB)
@@ -775,6 +776,7 @@ Err:
                         If Not mcMisc.SilentMode Then mcFloatingStatus.FloatingStatus(100, iFileSize)
                      End If
                      FileClose(iFileNum)
+                     iFileNum = 0
                      Dim iRstat As Short = 0
                      Parm.Value = asMasterBLOB
                      Dim sDbmsParamPrefix As String = String.Empty
@@ -824,6 +826,7 @@ Err:
          iRetCode = 0
       Finally
          DBMousePointer(False, iMousePointer)
+         If iFileNum <> 0 Then FileClose(iFileNum)
          If bLockTaken Then Monitor.Exit(mobjLock)
 
          ' Return code is 0 on error, -1 on success
