@@ -30,7 +30,7 @@ Partial Public Class NGEPMCDBADO
         Dim bParsed As Boolean
         Dim iContinue As Short
         Dim iCounter As Short
-        Dim iPos As Short
+        Dim iPos As Integer
 
         On Error Resume Next
 

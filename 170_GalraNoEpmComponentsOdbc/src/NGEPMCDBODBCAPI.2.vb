@@ -347,7 +347,7 @@ Partial Public Class NGEPMCDBODBCAPI
     Public Function DBCheckSQL(ByVal sSQL As String) As String Implements INGEPMCDB.DBCheckSQL
         Dim bInsertHasInsert, bCreateTempTableNoQuote As Boolean
         Dim sRet, sUpper As String
-        Dim iCount, iPos As Short
+        Dim iCount As Short, iPos As Integer
         'SBEG - 1.116
         sRet = String.Empty
         sUpper = String.Empty
