@@ -39,6 +39,7 @@ Partial Public Class NGEPMCDBADO
         Dim iBeginDeadLock As Short
 
         Dim bDoResubmit As Boolean
+        Dim bLockTaken As Boolean
 
         Dim lRetval As Short
 
@@ -152,7 +153,10 @@ Partial Public Class NGEPMCDBADO
                 End If
                 mcMisc.SuppressMessageBox = True
                 'sync now
-                Monitor.Enter(mobjLock)
+                If Not bLockTaken Then
+                    Monitor.Enter(mobjLock)
+                    bLockTaken = True
+                End If
                 OpenConnection()
                 If Not acTransTS(1) Is Nothing AndAlso acTransTS(1).SetIsolationLevel <> IsolationLevel.ReadCommitted Then
                     mDbTransaction = macConstants(Me.meConnectionID).DbConnection.BeginTransaction(acTransTS(1).SetIsolationLevel)
@@ -311,6 +315,7 @@ Partial Public Class NGEPMCDBADO
                         Me.mDbTransaction.Dispose()
                         Me.mDbTransaction = Nothing
                     Catch
+                        lRetval = 0
                     End Try
 
                     If lRetval <> -1 Then lReturn = lRetval
@@ -344,17 +349,21 @@ Partial Public Class NGEPMCDBADO
             End If
         Finally
             If Not Me.mDbTransaction Is Nothing AndAlso Not Me.mDbTransaction.Connection Is Nothing Then
+                lReturn = 0
                 Try
                     If Not Me.mDbReader Is Nothing AndAlso Not Me.mDbReader.IsClosed Then
                         Me.mDbReader.Close()
                     End If
-                    Me.mDbTransaction.Commit()
+                    Me.mDbTransaction.Rollback()
                 Catch
-                    Me.mDbReader.Close()
-                    Me.mDbTransaction.Commit()
+                    Try
+                        If Not Me.mDbReader Is Nothing Then Me.mDbReader.Close()
+                        Me.mDbTransaction.Rollback()
+                    Catch
+                    End Try
                 End Try
             End If
-            If Not gbTSEnableFlag Or lEndTS = -1 Then
+            If bLockTaken Then
                 Monitor.Exit(mobjLock)
             End If
             DBMousePointer(False, lError)
