@@ -20,6 +20,7 @@ Partial Public Class NGEPMCDBADO
             If Not bInProgress Then
                 OpenConnection()
                 mDbCommand.CommandText = sSQL
+                iRetCode = -1
             Else
                 iRetCode = -1
             End If
