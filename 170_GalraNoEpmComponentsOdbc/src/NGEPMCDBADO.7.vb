@@ -120,6 +120,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 
 				If (Not iRetcode) Then
 					vm_retval = "ERROR"
+					If mDbReader IsNot Nothing Then mDbReader.Close() : mDbReader = Nothing
 					DBGetDateTime = vm_retval 'UPGRADE_WARNING: Couldn't resolve default property of object DBGetDateTime. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					Exit Function
 				End If
@@ -234,9 +235,10 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 			vm_retval = sRetval
 
 		Catch ex As Exception
-			' Errors are logged, not rethrown. The caller then gets whatever sRetval held, usually
-			' an empty string rather than ERROR.
+			' Errors are logged, not rethrown. The caller then gets ERROR.
 			LogDBError(ex, Nothing)
+			sRetval = "ERROR"
+			If mDbReader IsNot Nothing Then mDbReader.Close() : mDbReader = Nothing
 		End Try
 
 
@@ -417,7 +419,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 				sFinalSql &= ConvertDbTypeValueToString(par.DbType, par.Value) & ", "
 			Next
 
-			sFinalSql = Microsoft.VisualBasic.Left(sFinalSql, Len(sFinalSql) - 2)
+			If cmd.Parameters.Count > 0 Then sFinalSql = Microsoft.VisualBasic.Left(sFinalSql, Len(sFinalSql) - 2) Else sFinalSql = mDbCommand.CommandText
 		End If
 
 		Return sFinalSql
@@ -648,8 +650,9 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 			'Close the connection
 			Me.CloseConnection()
 		Catch ex As Exception
-			' The error is logged and rethrown, and CloseConnection is skipped on this path.
+			' The error is logged, the connection is closed, and the error is rethrown.
 			LogDBError(ex, Nothing)
+			Me.CloseConnection()
 			Throw ex
 		End Try
 
