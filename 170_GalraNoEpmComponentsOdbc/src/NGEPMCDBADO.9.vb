@@ -450,7 +450,7 @@ Partial Public Class NGEPMCDBADO
                         ' undeleted rows.
                         If sPrefix = "MF" Then
                             'Check to see if the table is the practice table
-                            If UCase(sTable) <> "practices" And bShowHiddenItems = False Then
+                            If UCase(sTable) <> "PRACTICES" And bShowHiddenItems = False Then
                                 tTrans.Where = "WHERE delete_ind = 'N' "
                             Else
                                 tTrans.Where = ""  '-- special case where we are modifing the practice table to not get a description
