@@ -270,7 +270,7 @@ Partial Public Class NGEPMCDBADO
                 sFile = Nothing
             End If
         Catch oex As Exception
-            Throw oex
+            ' Exceptions are not propagated out of the finalizer.
         End Try
     End Sub
 
@@ -379,10 +379,10 @@ Partial Public Class NGEPMCDBADO
 
         '- format statment to be read
         If DBMS = DBMSList.ngOracle Then
-            ' Line breaks are removed, not replaced, so the keyword searches below match only
-            ' where a real space sits on each side of SET and FROM.
+            ' Line breaks are replaced by spaces, so the keyword searches below also match SET
+            ' and FROM next to a line break.
             If (InStr(1, sUpdateStatement, vbCrLf) <> 0) Then
-                sUpdateStatement = Replace(sUpdateStatement, vbCrLf, String.Empty)
+                sUpdateStatement = Replace(sUpdateStatement, vbCrLf, " ")
             End If
 
             '- all update statements must have the set follow the update and if there is to be any data

@@ -204,7 +204,7 @@ Partial Public Class NGEPMCDBODBCAPI
 
             'Changed temp blob table to not look for carriage return for update statement
             If InStr(1, sUpdateStatement, vbCrLf) Then
-                sUpdateStatement = Replace(sUpdateStatement, vbCrLf, String.Empty)
+                sUpdateStatement = Replace(sUpdateStatement, vbCrLf, " ")
             End If
 
             iSetBegin = InStr(1, UCase(sUpdateStatement), " SET ")
