@@ -46,7 +46,7 @@ Partial Public Class NGEPMCDBADO
             ' Timer counts seconds since midnight, and mlCTTimer is Shared, so across all
             ' instances the code_tables timestamp is read at most once every 120 seconds.
             ' Calls in between return -1 without touching the database.
-            If DateAndTime.Timer - mlCTTimer > 120 Then
+            If DateAndTime.Timer - mlCTTimer > 120 OrElse DateAndTime.Timer < mlCTTimer Then
                 mlCTTimer = CInt(DateAndTime.Timer)
             Else
                 DBRefreshMasters = -1
@@ -88,7 +88,7 @@ Partial Public Class NGEPMCDBADO
                 ' ML_NOW skips both the 30-second throttle and the timestamp compare, so it
                 ' always reloads and leaves msSaveTSML as it was.
                 If sTableType = "ML" Then
-                    If DateAndTime.Timer - mlMLTimer > 30 Then
+                    If DateAndTime.Timer - mlMLTimer > 30 OrElse DateAndTime.Timer < mlMLTimer Then
                         mlMLTimer = CInt(DateAndTime.Timer)
                     Else
                         DBRefreshMasters = -1

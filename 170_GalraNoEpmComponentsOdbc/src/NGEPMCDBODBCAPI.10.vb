@@ -73,7 +73,7 @@ Partial Public Class NGEPMCDBODBCAPI
 
 			Case "CT"
 				'use DS_NEW_AND_MODIFIED_TS
-				If DateAndTime.Timer - mlCTTimer <= 120 Then
+				If DateAndTime.Timer - mlCTTimer <= 120 AndAlso DateAndTime.Timer >= mlCTTimer Then
 					DBRefreshMasters = -1
 					GoTo DBRefreshMastersExit
 				End If
@@ -174,7 +174,7 @@ Partial Public Class NGEPMCDBODBCAPI
 				'Load master list array!
 				If sTableType = "ML" Then
 					'use DS_NEW_AND_MODIFIED_TS
-					If DateAndTime.Timer - mlMLTimer <= 30 Then
+					If DateAndTime.Timer - mlMLTimer <= 30 AndAlso DateAndTime.Timer >= mlMLTimer Then
 						DBRefreshMasters = -1
 						GoTo DBRefreshMastersExit
 					End If
@@ -329,7 +329,7 @@ DBRefreshMastersExit:
 					End If
 					alMaxLength(CT) = CShort(mcolDBColumns.Item(UCase$(cTrans.Table) & "." & sTemp).ColumnLength)
 				Next
-				On Error GoTo 0
+				On Error GoTo DBSetMaxLengthsError
 				retval = -1
 			Else
                 'If Masters have not been refreshed or all columns were requested,
