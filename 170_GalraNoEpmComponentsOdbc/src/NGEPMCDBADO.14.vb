@@ -476,10 +476,6 @@ Partial Public Class NGEPMCDBADO
 		Threading.Monitor.Enter(mobjLock)
 		Try
 		
-		' Slots are numbered 1 to Count to match lCounter. Slots for unselected items stay
-		' Nothing.
-		ReDim cTransTS(oTrans.ListItems.Count)
-		
 		' Only the first three letters count, case-insensitively. SEL and SP_ load data, REP and
 		' INS write data, and any other prefix returns 0.
 		sTrans = UCase(Left(cTrans.Trans, 3))
@@ -488,6 +484,9 @@ Partial Public Class NGEPMCDBADO
 		ElseIf sTrans = "REP" OrElse sTrans = "INS" Then
 			Select Case UCase(TypeName(oTrans)).Replace("MITAREX", "NGEPMC")
 				Case "SSCOMBOBOXEX", "AXSSCOMBOBOXEX", "NGEPMCCOMBOEX"
+					' Slots are numbered 1 to Count to match lCounter. Slots for unselected items stay
+					' Nothing.
+					ReDim cTransTS(oTrans.ListItems.Count)
 					iReturn = -1
 					' REP first deletes the rows that match Where, then inserts the selected
 					' items. For INS, iReturn is already -1, so the delete is skipped.

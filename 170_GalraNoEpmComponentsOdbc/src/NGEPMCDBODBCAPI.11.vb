@@ -19,8 +19,8 @@ Partial Public Class NGEPMCDBODBCAPI
 		Dim a() As MITAREXTransTSType
 		Dim v(1) As Object
 		Monitor.Enter(mobjLock)
+		Try
 
-		ReDim a(oTrans.ListItems.Count)
 		Select Case UCase(VB.Left(cTrans.Trans, 3))
 			Case "SEL", "SP_"
 				iMsgReply = DBLoadMulti(oTrans, cTrans, iNumCols, lNumRows)
@@ -28,6 +28,7 @@ Partial Public Class NGEPMCDBODBCAPI
 			Case "REP", "INS"
 				Select Case UCase(TypeName(oTrans))
 					Case "SSCOMBOBOXEX", "AXSSCOMBOBOXEX", "NGEPMCCOMBOEX"
+						ReDim a(oTrans.ListItems.Count)
 						iMsgReply = True
 						If UCase(VB.Left(cTrans.Trans, 3)) = "REP" Then
 							cTrans2 = New MITAREXTransType
@@ -73,7 +74,9 @@ Partial Public Class NGEPMCDBODBCAPI
 				Array.Clear(v, 0, v.Length)
 		End Select
 
-		Monitor.Exit(mobjLock)
+		Finally
+			Monitor.Exit(mobjLock)
+		End Try
 		DBTransMulti = iMsgReply
 
 	End Function
@@ -96,6 +99,7 @@ Partial Public Class NGEPMCDBODBCAPI
 		Dim mcInsertClob As String = String.Empty 'Holds any Clobs that need to be inserted, ex: sClob1 as clob; sClob2 as clob;
 		Dim mcClobData As String = String.Empty 'Actual Clob Data.  We pass this into the procedure
 		Monitor.Enter(mobjLock)
+		Try
 
 		Select Case cTrans.Trans.Substring(0, 3).ToUpper()
 			Case "SEL", "SP_"
@@ -396,7 +400,9 @@ Partial Public Class NGEPMCDBODBCAPI
 
 DBTransSingle_End:
 		oTS = Nothing
-		Monitor.Exit(mobjLock)
+		Finally
+			Monitor.Exit(mobjLock)
+		End Try
 	End Function
 
 End Class
