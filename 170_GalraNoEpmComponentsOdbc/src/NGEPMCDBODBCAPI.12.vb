@@ -239,6 +239,7 @@ Partial Public Class NGEPMCDBODBCAPI
                     End If
             End Select
         Catch
+            liRetCode = 0
         Finally
             System.Threading.Monitor.Exit(mobjLock)
         End Try
