@@ -30,6 +30,7 @@ int ShowWindow(HWND h, int cmd) { (void)h; (void)cmd; return 0; }
 int SetWindowPos(HWND h, HWND after, int x, int y, int cx, int cy, uint32_t f) { (void)h; (void)after; (void)x; (void)y; (void)cx; (void)cy; (void)f; return 0; }
 HWND SetParent(HWND child, HWND parent) { (void)child; (void)parent; return 0; }
 int DestroyWindow(HWND h) { (void)h; return 0; }
+int DestroyIcon(intptr_t h) { (void)h; return 0; }
 int GetWindowPlacement(HWND h, void *wp) { (void)h; (void)wp; return 0; }
 int SetWindowPlacement(HWND h, const void *wp) { (void)h; (void)wp; return 0; }
 int GetWindowRect(HWND h, void *rect) { (void)h; (void)rect; return 0; }
