@@ -36,7 +36,7 @@ Public Class ProviderLookupTests
     End Sub
 
     ''' <summary>Opens the lookup, hands it to [act] once shown, closes the messages it shows; returns the form and messages.</summary>
-    Private Shared Function Lookup(ByVal act As Action(Of Form), ByVal messages As List(Of String)) As ProviderLookupForm
+    Private Shared Function Lookup(ByVal act As Action(Of Form), ByVal messages As List(Of String), Optional ByVal eMode As ProviderLookupMode = ProviderLookupMode.None) As ProviderLookupForm
         Dim oMisc As New MITAREXMisc
         oMisc.ErrorLogfile = IO.Path.Combine(IO.Path.GetTempPath(), "providerlookup-tests.log")
         oMisc.User = "93401"
@@ -49,6 +49,7 @@ Public Class ProviderLookupTests
         Dim bActed As Boolean = False
         UiDriver.Run(Function()
                          oForm = New ProviderLookupForm(oMisc, oODBC, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook())
+                         oForm.Mode = eMode
                          oForm.Go()
                          Return True
                      End Function,
@@ -85,6 +86,18 @@ Public Class ProviderLookupTests
         Assert.Equal("1", found)
         Assert.Equal(ProviderId.ToString(), oForm.ProviderID, ignoreCase:=True)
         Assert.Equal("Zzlookup, Ann MD", oForm.ProviderName)
+    End Sub
+
+    ' Opened for a referring provider, the lookup keeps its type filter: a provider not marked as referring is not found.
+    <Fact>
+    Public Sub ReferringLookupFindsOnlyReferringProviders()
+        Dim messages As New List(Of String)
+        Lookup(Sub(form)
+                   UiDriver.Find(Of TextBox)(form, "txtLast").Text = "Zzlookup"
+                   UiDriver.Find(Of Button)(form, "cmdFind").PerformClick()
+               End Sub, messages, ProviderLookupMode.Referring)
+
+        Assert.Equal(New String() {"No records were found!"}, messages.ToArray())
     End Sub
 
     ' Find with nothing typed or chosen gives the lookup's own message and searches nothing.
