@@ -42,6 +42,14 @@ Public Class CompressionTests
         Assert.Equal("2020-01-02 13:04:06", sDate)
     End Sub
 
+    ' With no password the archive is left plain, so any unzip tool opens it.
+    <Fact>
+    Public Sub ZipWithoutPasswordIsNotEncrypted()
+        Using zip = Ionic.Zip.ZipFile.Read(MakeZip(""))
+            Assert.False(zip.Entries.Single().UsesEncryption)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PasswordProtectedZipOpensOnlyWithItsPassword()
         Dim oZip As New ZENREROCompression
