@@ -50,6 +50,13 @@ Public Class IcsSystemSetupTests
         End Using
     End Sub
 
+    ' Saving document types when none has changed runs nothing and does not fail.
+    <Fact>
+    Public Sub SavingUnchangedDocumentTypesDoesNothing()
+        Dim oTypes As New ZENRERODocTypes(Nothing, Nothing)
+        oTypes.Save()
+    End Sub
+
     ' A new storage location (a share) is saved with its type and path.
     <Fact>
     Public Sub StorageLocationIsSaved()
