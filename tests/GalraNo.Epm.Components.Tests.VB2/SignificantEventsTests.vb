@@ -65,4 +65,15 @@ Public Class SignificantEventsTests
         Assert.Equal(0D, m_Session.Local.ExecuteScalar("SELECT count(*) FROM sig_events WHERE practice_id = '9351'"))
     End Sub
 
+    ' A person with a saved event is reported as having events.
+    <Fact>
+    Public Sub PersonWithASavedEventHasEvents()
+        Assert.Empty(Record(EventIDConstants.mmChartCreated))
+        Dim layer = New MITAREXSigEvents(m_Session.Misc, m_Session.Odbc).MMLayers.Add(Nothing)
+        layer.MMEvents.MMSourceIDs(SourceIDConstants.mmSourcePersonID).ID = m_Person
+        Dim bExist As Boolean
+        Assert.Empty(EpmSession.Shown(Sub() bExist = layer.MMEvents.Exist))
+        Assert.True(bExist)
+    End Sub
+
 End Class
