@@ -150,9 +150,9 @@ Partial Public Class NGEPMCDBADO
 						' session in between is left alone.
 						cTrans.Where = "where counter_type = 'appt_nbr' and modify_timestamp=" & sApptNbrLastModifiedString
 						DBCounterProcesstTransUpdate(avTrans, cTrans, bExecFlag, DBCounter)
-						' No matching row means the stamp has moved on since GetNext; the result
-						' then becomes 9 in place of the row count or SQL text.
-						If cTrans.Rows = 0 Then DBCounter = 9
+						' When the update ran and matched no row, the stamp has moved on since
+						' GetNext; the result then becomes 9 in place of the row count.
+						If bExecFlag AndAlso cTrans.Rows = 0 Then DBCounter = 9
 					Case CounterMode.ngCounterModeDisplay
 						DBCounter = DBFormat(sUpdateValue, TransTypeFormat.mmFormatCounter, True)
 					Case CounterMode.ngCounterModeDatabase
@@ -179,7 +179,7 @@ Partial Public Class NGEPMCDBADO
 						If DBMS = DBMSList.ngOracle Then sApptNbrLastModifiedString = "TO_TIMESTAMP(" & FormatQuotesBase(msBatchNbrLastModified, TransTypeFormat.mmFormatBlanktoNull) & ",'YYYY-MM-DD HH24:MI:SS.FF9')" Else sApptNbrLastModifiedString = "'" & msBatchNbrLastModified & "'"
 						cTrans.Where = "where counter_type = 'ics_batch_nbr' and modify_timestamp=" & sApptNbrLastModifiedString
 						DBCounterProcesstTransUpdate(avTrans, cTrans, bExecFlag, DBCounter)
-						If cTrans.Rows = 0 Then DBCounter = 9
+						If bExecFlag AndAlso cTrans.Rows = 0 Then DBCounter = 9
 					Case CounterMode.ngCounterModeDisplay
 						DBCounter = DBFormat(sUpdateValue, TransTypeFormat.mmFormatCounter, True)
 					Case CounterMode.ngCounterModeDatabase
@@ -206,7 +206,7 @@ Partial Public Class NGEPMCDBADO
 						If DBMS = DBMSList.ngOracle Then sApptNbrLastModifiedString = "TO_TIMESTAMP(" & FormatQuotesBase(msDocumentNbrLastModified, TransTypeFormat.mmFormatBlanktoNull) & ",'YYYY-MM-DD HH24:MI:SS.FF9')" Else sApptNbrLastModifiedString = "'" & msDocumentNbrLastModified & "'"
 						cTrans.Where = "where counter_type = 'ics_doc_nbr' and modify_timestamp=" & sApptNbrLastModifiedString
 						DBCounterProcesstTransUpdate(avTrans, cTrans, bExecFlag, DBCounter)
-						If cTrans.Rows = 0 Then DBCounter = 9
+						If bExecFlag AndAlso cTrans.Rows = 0 Then DBCounter = 9
 					Case CounterMode.ngCounterModeDisplay
 						DBCounter = DBFormat(sUpdateValue, TransTypeFormat.mmFormatCounter, True)
 					Case CounterMode.ngCounterModeDatabase

@@ -219,7 +219,7 @@ Partial Public Class NGEPMCDBODBCAPI
                         ' Zero rows means the optimistic check on modify_timestamp failed, so
                         ' the caller gets "9" in place of the normal result and must treat it
                         ' as a conflict rather than a stored counter.
-                        If cTrans.Rows = 0 Then
+                        If bExecFlag AndAlso cTrans.Rows = 0 Then
                             'if this is 0, the modify_timestamp for the counter record has been updated by another user.
                             DBCounter = CStr(9)
                         End If
@@ -266,7 +266,7 @@ Partial Public Class NGEPMCDBODBCAPI
                         cTrans.Where = "where counter_type = 'ics_batch_nbr' and modify_timestamp=" + sTimeStamp
 
                         Call DBCounterProcesstTransUpdate(vParams, cTrans, bExecFlag, DBCounter)
-                        If cTrans.Rows = 0 Then
+                        If bExecFlag AndAlso cTrans.Rows = 0 Then
                             'if this is 0, the modify_timestamp for the counter record has been updated by another user.
                             DBCounter = CStr(9)
                         End If
@@ -313,7 +313,7 @@ Partial Public Class NGEPMCDBODBCAPI
                         cTrans.Where = "where counter_type = 'ics_doc_nbr' and modify_timestamp=" + sTimeStamp
 
                         Call DBCounterProcesstTransUpdate(vParams, cTrans, bExecFlag, DBCounter)
-                        If cTrans.Rows = 0 Then
+                        If bExecFlag AndAlso cTrans.Rows = 0 Then
                             'if this is 0, the modify_timestamp for the counter record has been updated by another user.
                             DBCounter = CStr(9)
                         End If
