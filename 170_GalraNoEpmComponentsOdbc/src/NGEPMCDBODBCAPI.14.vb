@@ -103,7 +103,8 @@ Partial Public Class NGEPMCDBODBCAPI
         ' and the older cached file is not reused.
         msImageText = sImageID & msKeyValue
 
-        ' From here on errors are not routed to ErrorHandler; they reach the caller directly.
+        ' From here on errors, except during the alternate select, are not routed to
+        ' ErrorHandler; they reach the caller directly.
         On Error GoTo 0
         sDBFile = DBCheckImageCache(msImageText, bCacheInd)
 
@@ -165,6 +166,7 @@ Partial Public Class NGEPMCDBODBCAPI
 
                     ' Routes the next query to the alternate connection; it must be set back to
                     ' primary afterwards or later queries go to the wrong database.
+                    On Error GoTo ErrorHandler
                     meConnectionID = ConnectionType.ngConnectionImages
 
                     With mcTrans
@@ -180,6 +182,7 @@ Partial Public Class NGEPMCDBODBCAPI
 
                     sFile = mcTrans.Vars(1)
                     meConnectionID = ConnectionType.ngConnectionPrimary
+                    On Error GoTo 0
                         
                 Case ImageStorageType.ngImageStorageUNC
 
@@ -193,7 +196,8 @@ Partial Public Class NGEPMCDBODBCAPI
 
             End Select
 
-            ' Rename, unzip and delete failures below are ignored and execution continues.
+            ' Rename, unzip and delete failures below are ignored and execution continues; a file
+            ' that is missing afterwards gives an empty sFile and False.
             On Error Resume Next
             If sStorageType = "Y" Then
                 ' The file is renamed with a .zip suffix before unzipping and the .zip is deleted
@@ -233,6 +237,11 @@ Partial Public Class NGEPMCDBODBCAPI
                 sFile = sNewFile
 
             End If
+            If Not File.Exists(sFile) Then
+                sFile = String.Empty
+                DBReadBinary = False
+                GoTo ExitProcedure
+            End If
             On Error GoTo 0
         Else
             'The image cache returned a valid file so use it instead of going to the database
@@ -253,7 +262,7 @@ ErrorHandler:
 
         ' Restores the primary connection when the alternate one may still be selected, so later
         ' calls do not hit the images database.
-        If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then
+        If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Or meStorageType = ImageStorageType.ngImageStorageAlternateDSN Then
             meConnectionID = ConnectionType.ngConnectionPrimary
         End If
 
@@ -401,7 +410,7 @@ ExitProcedure:
 
 ErrorHandler:
 
-        If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then
+        If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Or meStorageType = ImageStorageType.ngImageStorageAlternateDSN Then
             meConnectionID = ConnectionType.ngConnectionPrimary
         End If
 
