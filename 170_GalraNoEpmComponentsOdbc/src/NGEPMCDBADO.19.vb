@@ -229,8 +229,10 @@ ErrorHandler:
         GoTo Cleanup
      Else
         On Error Resume Next
-        ' The zip gets the cache name built with bCacheInd True, and rename errors are ignored.
-        ' FileLen below raises if the zip is not at the new name.
+        ' The zip gets the cache name built with bCacheInd True; a zip left at that name by an
+        ' earlier save is removed first. Rename errors are ignored. FileLen below raises if the
+        ' zip is not at the new name.
+        If UCase$(sTempZipFile) <> UCase$(DBGetImageCacheFile(sImageID, True, False) & ".zip") Then File.Delete(DBGetImageCacheFile(sImageID, True, False) & ".zip")
         Rename(sTempZipFile, DBGetImageCacheFile(sImageID, True, False) & ".zip")
         sTempZipFile = DBGetImageCacheFile(sImageID, True, False) & ".zip"
         Err.Clear()

@@ -85,6 +85,7 @@ Partial Public Class NGEPMCDBODBCAPI
 
 		'Rename file after compression
 		On Error Resume Next
+		If UCase(sZipFile) <> UCase(DBGetImageCacheFile(sImageID, True, False) & ".zip") Then System.IO.File.Delete(DBGetImageCacheFile(sImageID, True, False) & ".zip")
 		Rename(sZipFile, DBGetImageCacheFile(sImageID, True, False) & ".zip")
 		sZipFile = DBGetImageCacheFile(sImageID, True, False) & ".zip"
 
@@ -175,6 +176,7 @@ Partial Public Class NGEPMCDBODBCAPI
 		End If
 
 		'Write to database
+		On Error GoTo PROC_ERROR
 		Threading.Monitor.Enter(mobjLock)
 		bLockTaken = True
 
@@ -220,10 +222,11 @@ Partial Public Class NGEPMCDBODBCAPI
 								End If
 								ReDim atData(9999)
 								For lCnt = 1 To lCntLimit
+									If iIndex <> -1 Then Exit For
 									'Update status bar
 									If bShowStatus = True Then
 										If mcMisc.SilentMode = False Then
-											mcFloatingStatus.FloatingStatus(CInt((lCnt * 10000 * 99) / lFileSize), lCnt * 10000, "", False)
+											mcFloatingStatus.FloatingStatus(CInt((CLng(lCnt) * 10000 * 99) / lFileSize), lCnt * 10000, "", False)
 										End If
 									End If
 									FileSystem.FileGet(iFilenum, atData)
@@ -238,8 +241,9 @@ Partial Public Class NGEPMCDBODBCAPI
 
 								'close input file
 								FileSystem.FileClose(iFilenum)
+								iFilenum = 0
 
-								iIndex = Attempt(modODBC.SQLParamData(lHstmt, 0), "DBWriteBinary SQLParamData", 1)
+								If iIndex = -1 Then iIndex = Attempt(modODBC.SQLParamData(lHstmt, 0), "DBWriteBinary SQLParamData", 1)
 
 								If iIndex = 2716 Then
 									mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBWriteBinary - " & "Image not saved.  Image size exceeded database driver limit.", MsgBoxStyle.Exclamation, "")
@@ -249,7 +253,7 @@ Partial Public Class NGEPMCDBODBCAPI
 					End If
 				End If
 
-				iIndex = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+				If iIndex = -1 Then iIndex = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary") Else DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
 
 				If (meImageStorage = ImageStorageType.ngImageStorageAlternateDSN) Then
 					meConnectionID = ConnectionType.ngConnectionPrimary
@@ -262,6 +266,7 @@ Partial Public Class NGEPMCDBODBCAPI
 					iIndex = 0
 					GoTo PROC_EXIT
 				End If
+				sUNCRelativePath = If(Right(msUNCPath, 1) = "\", msUNCPath, msUNCPath & "\") & GetFileName(sZipFile)
 
 		End Select
 
@@ -334,7 +339,7 @@ Partial Public Class NGEPMCDBODBCAPI
 		On Error GoTo 0
 
 PROC_EXIT:
-		If bLockTaken Then Threading.Monitor.Exit(mobjLock)
+		If bLockTaken Then Threading.Monitor.Exit(mobjLock) : bLockTaken = False
 		DBMousePointer(False, 0)
 
 		cFileCompression = Nothing
@@ -342,6 +347,12 @@ PROC_EXIT:
 		Erase atTrans
 
 		DBWriteBinary = iIndex
+		Exit Function
+
+PROC_ERROR:
+		If iFilenum <> 0 Then FileSystem.FileClose(iFilenum)
+		If bLockTaken Then Threading.Monitor.Exit(mobjLock)
+		Throw Err.GetException()
 
 	End Function
 
