@@ -135,6 +135,7 @@ Partial Public Class NGEPMCDBODBCAPI
 				
 				If Not lRetStatus Then
 					DBLoadColumns = 0
+					lRetStatus = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBLoadColumns")
 					GoTo DBLoadColumnsExit
 				End If
 				
@@ -228,6 +229,7 @@ DBLoadColumnsExit:
 		
 		lDataLen = 50
 		System.Threading.Monitor.Enter(mobjLock)
+		On Error GoTo DBLoadProcedureParmsError
 		
 		lSuccess = Attempt((modODBC.SQLAllocStmt(macConstants(meConnectionID).Hdbc, hstmt)), "DBLoadProcedureParms SQLAllocStmt", 1)
 		
@@ -242,6 +244,7 @@ DBLoadColumnsExit:
 		
 		If Not lSuccess Then
 			DBLoadProcedureParms = 0
+			System.Threading.Monitor.Exit(mobjLock)
 			Exit Function
 		End If
 		
@@ -303,6 +306,11 @@ DBLoadColumnsExit:
 		DBLoadProcedureParms = -1
 		System.Threading.Monitor.Exit(mobjLock)
 		oMITAREXProcedureParm = Nothing
+		Exit Function
+		
+DBLoadProcedureParmsError: 
+		System.Threading.Monitor.Exit(mobjLock)
+		Err.Raise(Err.Number, Err.Source, Err.Description)
 	End Function
 	
 	'processes theDBGetImageCacheFileDBGetImageCacheFile and checks for first, BCACHE_IND, folder and then
@@ -384,8 +392,8 @@ lbl_Exit:
 							If .ListItems.Item(iRowCount).Selected Then
 								If modODBC.String_parse(.ListItems.Item(iRowCount).TagVariant, vbTab, iKeyColumn, iKeyColumn) <> "SELF" Then
 									sList = sList & "'" & Replace(modODBC.String_parse(.ListItems.Item(iRowCount).TagVariant, vbTab, iKeyColumn, iKeyColumn), "'", "''") & "',"
+									bGotOne = True
 								End If
-								bGotOne = True
 							End If
 						End If
 					End With
@@ -447,18 +455,20 @@ lbl_Exit:
 		waListData = Nothing
 		adThisData(0) = New MITAREXTransTSType
 		
-		' tells us if we want to empty the table before the insert
-		If bTruncateTable Then
-			adThisData(0).Sql = "DELETE FROM " & sBatchInsertTable
-			DBBatchInsert = DBExecManyTS(adThisData, False, False)
-		End If
-		
 		' get the file handle
 		iFileNumber = FreeFile
 		' open the batch file
 		FileOpen(iFileNumber, sBatchInsertFile, OpenMode.Input)
 		
 		If Err.Number = 0 Then
+			On Error GoTo DBBatchInsertError
+			
+			' tells us if we want to empty the table before the insert
+			If bTruncateTable Then
+				adThisData(0).Sql = "DELETE FROM " & sBatchInsertTable
+				DBBatchInsert = DBExecManyTS(adThisData, False, False)
+				adThisData(0) = New MITAREXTransTSType
+			End If
 			
 			' get the first record
 			sOb7Data = LineInput(iFileNumber)
@@ -556,7 +566,7 @@ lbl_Exit:
 				If DBBatchInsert = -1 Then
 					' now check to see that the number of records inserted is the
 					' same as the number of records in the file
-					If iRecCount <> CDbl(Trim(waListData(1, 1))) Then
+					If bTruncateTable AndAlso iRecCount <> CDbl(Trim(waListData(1, 1))) Then
 						'UPGRADE_TODO: Couldn't resolve default property of object mcMisc.ErrorContactMsg. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 						Call mcMisc.ShowMessageBox("Error: The number of inserted rows (" & Trim(waListData(1, 1)) & ") does not match with number of records in the supplied file (" & Trim(CStr(iRecCount)) & ")." & vbCrLf & vbCrLf & mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
 					End If
@@ -564,6 +574,8 @@ lbl_Exit:
 			End If
 		End If
 		
+DBBatchInsertCleanup: 
+		On Error Resume Next
 		transType = Nothing
 		Erase adThisData
 		adThisData = Nothing
@@ -575,7 +587,12 @@ lbl_Exit:
 		On Error GoTo 0
 		
 		DBMousePointer(False, lCursor)
+		Exit Function
 		
+DBBatchInsertError: 
+		FileClose(iFileNumber)
+		DBBatchInsert = 0
+		Resume DBBatchInsertCleanup
 	End Function
 	
 	Private Function GetSQLLogDirectory() As String
