@@ -124,7 +124,9 @@ ErrorHandler:
                 Return GetPref(CacheNameEnum.ngPracImgCapture, ePref - 200, bFormatRaw, 200)
 
             Case 1300 To 1399
-                vPracPref = GetPref(CacheNameEnum.ngPracInterop, ePref - 300, bFormatRaw, 300).ToString
+                vPracPref = GetPref(CacheNameEnum.ngPracInterop, ePref - 300, bFormatRaw, 300)
+                If vPracPref Is Nothing Then Return Nothing
+                vPracPref = vPracPref.ToString
                 ' Only for ID 1307, a stored value that is neither empty nor "False" is used as
                 ' sPath for DBReadBinary. The text it fills into sValue is then returned instead
                 ' of the stored value.
@@ -432,6 +434,7 @@ ExitHere:
         Dim iNum10Thou As Integer
         Dim iNumRemainder As Integer
         Dim iReturn As Integer
+        Dim bLocked As Boolean = False
 
         iReturn = False
         On Error GoTo ErrorHandler
@@ -459,6 +462,7 @@ ExitHere:
 
         'LOCK
         System.Threading.Monitor.Enter(mobjLock)
+        bLocked = True
 
         'allocate a statement handle
 
@@ -529,6 +533,7 @@ ExitHere:
                         ReDim sDataBuffer(9999)
 
                         For i = 1 To iNum10Thou
+                            If iRC <> -1 Then Exit For
                             If bBoolStatus And Not mcMisc.SilentMode Then
                                 ' Progress scales to 99 so that 100 is only shown after the last
                                 ' block. For 25000 bytes, i=1 gives 40 and i=2 gives 79. CDbl
@@ -549,7 +554,7 @@ ExitHere:
 
                         ' This final SQLParamData call completes the data-at-execution statement
                         ' after the last block has been sent.
-                        iRC = Attempt(SQLParamData(hStmt, iDataLen), "DBWriteBinarySQL SQLParamData", 1)
+                        If iRC = -1 Then iRC = Attempt(SQLParamData(hStmt, iDataLen), "DBWriteBinarySQL SQLParamData", 1)
                         If iRC = 2716 Then
                             mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBWriteBinarySQL - Data not saved.  Binary data size exceeded database driver limit.", MsgBoxStyle.Exclamation, "")
                         End If
@@ -559,8 +564,8 @@ ExitHere:
         End If
 
         ' This ends the transaction on the current connection's handles whether or not the earlier
-        ' steps returned -1.
-        iRC = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+        ' steps returned -1; a failure of an earlier step stays the result.
+        If iRC = -1 Then iRC = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary") Else DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
 
         ' For JF properties, move from the image storage db back to the primary db, if necessary.
         If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then
@@ -570,7 +575,7 @@ ExitHere:
 ExitHere:
         DBMousePointer(False, 0)
         'UNLOCK
-        System.Threading.Monitor.Exit(mobjLock)
+        If bLocked Then System.Threading.Monitor.Exit(mobjLock)
 
         Return iRC
 
@@ -580,6 +585,8 @@ ErrorHandler:
         ' From here on, an error in the cleanup calls goes to the caller instead of re-entering
         ' ErrorHandler.
         On Error GoTo 0
+
+        If iFileNum <> 0 Then FileClose(iFileNum)
 
         iRC = Attempt(SQLParamData(hStmt, iDataLen), "DBWriteBinary SQLParamData", 1)
 
