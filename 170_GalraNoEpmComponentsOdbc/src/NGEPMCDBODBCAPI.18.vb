@@ -505,11 +505,11 @@ ErrorHandler:
             If sValue = vbNullString Then
                 GetDBFieldIsStringOrNull = sField & " IS NULL "
             Else
-                GetDBFieldIsStringOrNull = sField & " = '" & sValue & "' "
+                GetDBFieldIsStringOrNull = sField & " = '" & Replace(sValue, "'", "''") & "' "
             End If
         Else
             ' With an empty sValue this matches both NULL and '' on SQL Server.
-            GetDBFieldIsStringOrNull = "isnull(" & sField & ",'')" & " = '" & sValue & "' "
+            GetDBFieldIsStringOrNull = "isnull(" & sField & ",'')" & " = '" & Replace(sValue, "'", "''") & "' "
         End If
 
     End Function
