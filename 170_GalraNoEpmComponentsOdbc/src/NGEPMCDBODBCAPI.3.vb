@@ -79,14 +79,14 @@ End Function
 Public Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String) As Short Implements INGEPMCDB.DBEndTrans
 
 	Dim iRC As Short
+	Dim iFreeRC As Short
 
 	iRC = Attempt(SQLTransact(macConstants(meConnectionID).Henv, Hdbc, SQL_COMMIT), "DBEndTrans SQLTransact", 1)
-	If iRC = -1 Or iRC = 0 Then
-		iRC = Attempt(SQLFreeStmt(Hstmt, SQL_CLOSE), "DBEndTrans SQLFreeStmt SQL_CLOSE", 1)
-		If iRC = -1 Or iRC = 0 Then
-			iRC = Attempt(SQLFreeStmt(Hstmt, SQL_DROP), "DBEndTrans SQLFreeStmt SQL_DROP", 1)
-		End If
+	iFreeRC = Attempt(SQLFreeStmt(Hstmt, SQL_CLOSE), "DBEndTrans SQLFreeStmt SQL_CLOSE", 1)
+	If iFreeRC = -1 Or iFreeRC = 0 Then
+		iFreeRC = Attempt(SQLFreeStmt(Hstmt, SQL_DROP), "DBEndTrans SQLFreeStmt SQL_DROP", 1)
 	End If
+	If iRC = -1 Or iRC = 0 Then iRC = iFreeRC
 
 	' Both -1 and 0 count as success here. 0 is folded into -1 so callers test only -1. Hstmt is
 	' cleared whether or not the frees succeeded.
@@ -136,6 +136,7 @@ Public Function DBRowCount(ByVal lHstmt As Integer) As Short Implements INGEPMCD
 	' The row count is an Integer but the result is Short. Resume Next skips a failed assignment
 	' instead of raising.
 	DBRowCount = lNumRows
+	If Err.Number <> 0 Then DBRowCount = -1
     On Error GoTo 0
 
     If gbLogSQLtoFile Then
@@ -254,11 +255,13 @@ Public Function DBExecManyTS(ByRef acTransTS() As MITAREXTransTSType, Optional B
 					If cCheckTS.Rows >= 1 Then
 						DBExecManyTS = DBGetTimeStamp(cCheckTS, "USER")
 					End If
+					DBExecManyTS = iTSError
 					GoTo DBExecManyTS_Exit
 				End If
 			Next
 			If iTSOk = 0 Then
 				iTSError = -1500
+				DBExecManyTS = iTSError
 				GoTo DBExecManyTS_Exit
 			End If
 		End If
@@ -284,7 +287,7 @@ Public Function DBExecManyTS(ByRef acTransTS() As MITAREXTransTSType, Optional B
 			End If
 			bNothingExecuted = True
 			For iIndex = 1 To iUpper
-				miLastExecManyErrorIndex = iIndex
+				If DBExecManyTS = -1 Then miLastExecManyErrorIndex = iIndex
 				If bShowStatus AndAlso Not mcMisc.SilentMode Then
 					' Scaled to at most 99: entry 1 of 3 shows 33.
 					mcFloatingStatus.FloatingStatus(CInt(iIndex / iUpper * 99), iIndex, "", False)
@@ -405,6 +408,7 @@ Public Function DBExecManyTS(ByRef acTransTS() As MITAREXTransTSType, Optional B
 				DBExecManyTS = iRC
 			End If
 			macConstants(meConnectionID).Hstmt = 0
+			lHstmt = 0
 		End If
 
 		mcMisc.SuppressMessageBox = False
@@ -439,6 +443,12 @@ DBExecManyTS_Exit:
 
 DBExecManyTS_Error:
 	mcMisc.MMErrorMsg(Err, TypeName(Me), "DBExecManyTS")
+	If lHstmt <> 0 Then
+		iRC = Attempt(SQLTransact(macConstants(meConnectionID).Henv, macConstants(meConnectionID).Hdbc, SQL_ROLLBACK), "DBExecManyTS Rollback", 1)
+		iRC = Attempt(SQLFreeStmt(lHstmt, SQL_DROP), "DBExecManyTS SQLFreeStmt SQL_DROP", 1)
+		macConstants(meConnectionID).Hstmt = 0
+		lHstmt = 0
+	End If
 	GoTo DBExecManyTS_Exit
 
 End Function
