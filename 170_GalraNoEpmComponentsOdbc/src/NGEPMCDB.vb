@@ -630,7 +630,7 @@ Public Class NGEPMCDB
            DBExecOne = moDB.DBExecOne(sSQL, lRows, bAllocateStatement)
        End Function
 
-       Public Function DBExecAsync(ByVal sSQL As String, ByVal lRows As Integer, ByVal bInProgress As Boolean) As Short
+       Public Function DBExecAsync(ByVal sSQL As String, ByRef lRows As Integer, ByVal bInProgress As Boolean) As Short
            CheckMisc()
            DBExecAsync = moDB.DBExecAsync(sSQL, lRows, bInProgress)
        End Function

@@ -11,7 +11,7 @@ Partial Public Class NGEPMCDBADO
     Implements INGEPMCDB
 
 
-    Public Function DBExecAsync(ByVal sSQL As String, ByVal lRows As Integer, ByVal bInProgress As Boolean) As Short Implements INGEPMCDB.DBExecAsync
+    Public Function DBExecAsync(ByVal sSQL As String, ByRef lRows As Integer, ByVal bInProgress As Boolean) As Short Implements INGEPMCDB.DBExecAsync
         Monitor.Enter(mobjLock)
         Try
             Dim iRetCode As Short

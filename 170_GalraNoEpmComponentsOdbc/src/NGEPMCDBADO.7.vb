@@ -286,8 +286,8 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 			sKey = String.Empty
 			For iCount = 0 To 3
 				' Each 3-digit group (0-999) gives two characters. Integer division by 36 gives
-				' 0-27, shown as 0-9 then A-R, since Asc("7") + 10 is "A". Mod 35 gives 0-34,
-				' shown as 0-9 then A-Y. For example, group 745 gives 20 and 10, so "KA". Four
+				' 0-27, shown as 0-9 then A-R, since Asc("7") + 10 is "A". Mod 36 gives 0-35,
+				' shown as 0-9 then A-Z. For example, group 745 gives 20 and 25, so "KP". Four
 				' groups plus the last one make the 10-character key.
 				iTimePart = Microsoft.VisualBasic.Val(Microsoft.VisualBasic.Mid(sTimeString, 1 + iCount * 3, 3)) \ 36
 				If iTimePart <= 9 Then
@@ -295,7 +295,7 @@ Partial Public Class NGEPMCDBADO : Implements INGEPMCDB
 				Else
 					iTimePart = iTimePart + Asc("7")
 				End If
-				iModVal = Microsoft.VisualBasic.Val(Microsoft.VisualBasic.Mid(sTimeString, 1 + iCount * 3, 3)) Mod 35
+				iModVal = Microsoft.VisualBasic.Val(Microsoft.VisualBasic.Mid(sTimeString, 1 + iCount * 3, 3)) Mod 36
 				If iModVal <= 9 Then
 					iModVal = iModVal + Asc("0")
 				Else

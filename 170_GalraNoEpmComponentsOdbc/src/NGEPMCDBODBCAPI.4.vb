@@ -36,7 +36,7 @@ Partial Public Class NGEPMCDBODBCAPI
     ''' False, then repeat with True while the result is 2 (SQL_STILL_EXECUTING). Hstmt must not
     ''' be replaced in between.
     ''' </summary>
-    Public Function DBExecAsync(sSQL As String, lRows As Integer, bInProgress As Boolean) As Short Implements INGEPMCDB.DBExecAsync
+    Public Function DBExecAsync(sSQL As String, ByRef lRows As Integer, bInProgress As Boolean) As Short Implements INGEPMCDB.DBExecAsync
         System.Threading.Monitor.Enter(mobjLock)
         Try
             Dim iStatus As Short
@@ -422,6 +422,8 @@ Partial Public Class NGEPMCDBODBCAPI
                         sSQL = "Select GETDATE()"
                     End If
             End Select
+            System.Threading.Monitor.Enter(mobjLock)
+            Try
             iStatus = Attempt(GalraNo.Epm.Components.Odbc.SQLAllocStmt(macConstants(meConnectionID).Hdbc, lHstmt), "DBGetDateTime SQLAllocStmt", 1)
             macConstants(meConnectionID).Hstmt = lHstmt
 
@@ -432,6 +434,7 @@ Partial Public Class NGEPMCDBODBCAPI
             ' Not on a Short is bitwise, so only -1 gives 0 and continues; any other status, 0
             ' included, returns "ERROR".
             If Not iStatus Then
+                DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBGetDateTime")
                 DBGetDateTime = "ERROR"
                 Exit Function
             End If
@@ -453,6 +456,9 @@ Partial Public Class NGEPMCDBODBCAPI
             gsCurrentDate = Left(sServerDateTime, 4) & Mid(sServerDateTime, 6, 2) & Mid(sServerDateTime, 9, 2)
             ' Kept in a form CDate can read back on the next call.
             msDBLastDateTime = Mid(sServerDateTime, 6, 2) & "/" & Mid(sServerDateTime, 9, 2) & "/" & Mid(sServerDateTime, 3, 2) & " " & DBFormat(sServerDateTime, TransTypeFormat.mmFormatDateTimeTime, True) & "M"
+            Finally
+                System.Threading.Monitor.Exit(mobjLock)
+            End Try
         End If
 
         ' Set on every call, cached or not, so the elapsed time in the check above counts from
@@ -567,16 +573,16 @@ Partial Public Class NGEPMCDBODBCAPI
             sServerDateTime = Mid(sServerDateTime, 3, 2) & Mid(sServerDateTime, 6, 2) & Mid(sServerDateTime, 9, 2) & Mid(sServerDateTime, 12, 2) & Mid(sServerDateTime, 15, 2) & Mid(sServerDateTime, 18, 2) & Mid(sServerDateTime, 21, 3)
             sKey = String.Empty
             For iPos = 0 To 3
-                ' Each group g gives two characters, g \ 36 and g Mod 35, with 0-9 mapped to
-                ' '0'-'9' and 10 upward to 'A' onward. For example, 123 gives 3 and 18, which
-                ' is "3I".
+                ' Each group g gives two characters, g \ 36 and g Mod 36, with 0-9 mapped to
+                ' '0'-'9' and 10 upward to 'A' onward. For example, 123 gives 3 and 15, which
+                ' is "3F".
                 iValue2 = Val(Mid(sServerDateTime, (1 + (iPos * 3)), 3)) \ 36
                 If iValue2 <= 9 Then
                     iValue2 = iValue2 + 48
                 Else
                     iValue2 = iValue2 + 55
                 End If
-                iValue1 = Val(Mid(sServerDateTime, (1 + (iPos * 3)), 3)) Mod 35
+                iValue1 = Val(Mid(sServerDateTime, (1 + (iPos * 3)), 3)) Mod 36
 
                 If iValue1 <= 9 Then
                     iValue1 = iValue1 + 48

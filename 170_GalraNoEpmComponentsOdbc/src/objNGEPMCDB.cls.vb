@@ -122,7 +122,7 @@ Public Interface INGEPMCDB
     ''' caller.
     ''' </summary>
     Function DBExecOne(sSQL As String, ByRef lRows As Integer, Optional bAllocateStatement As Boolean = True) As Short
-    Function DBExecAsync(sSQL As String, lRows As Integer, bInProgress As Boolean) As Short
+    Function DBExecAsync(sSQL As String, ByRef lRows As Integer, bInProgress As Boolean) As Short
     Function DBExecDirectAsync(bInProgress As Boolean, lHstmt As Integer, sSQL As String, ByRef sError As String) As Short
     Function DBFormat(sItem As String, iType As TransTypeFormat, bSwitch As Boolean) As String
     ''' <summary>
