@@ -213,7 +213,7 @@ ODBC_Err:
 
         mcMisc.GetCommonStrings(mcMisc.ERROR_MSG, sTitle, sMsg)
         MsgBox(sTitle + " (" + sMsg + ")" + " - Function 'DBGetTimeStamp'")
-        DBGetTimeStamp = -1
+        DBGetTimeStamp = 0
 
     End Function
 
@@ -292,11 +292,12 @@ ODBC_Err:
 
         cTrans.CodeListFile(2) = "ct_state"
         iRet = DBLoadSingle(oTrans, cTrans, Nothing)
+        DBGetZipData = iRet
+        Exit Function
 
-' Both success and errors reach this point. After an error, the last iRet set is returned, which
-' is 0 if no call completed.
+' Errors reach this point and return 0.
 ODBC_Err:
-
+        iRet = 0
         DBGetZipData = iRet
 
     End Function
@@ -509,7 +510,7 @@ DBInitDSNExit:
                     "EPM_image_alt_data_source, site_id, replication_role, " &
                     "isnull(epm_pay_entry_acct_limit,0), " &
                     "report_read_unc_ind, single_signon_parms "
-            .FormatCol(12) = TransTypeFormat.mmFormatLongText 'FIN-2936
+            .FormatCol(8) = TransTypeFormat.mmFormatLongText 'FIN-2936
 
         End With
 
