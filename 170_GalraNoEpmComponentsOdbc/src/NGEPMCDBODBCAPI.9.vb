@@ -178,7 +178,7 @@ Partial Public Class NGEPMCDBODBCAPI
                     Case "SIDTEDIT", "MMDATECOMBO", "NGEPMCDATECOMBO", "NUMERICUPDOWN", "TEXTBOX", "SSDROPDOWNEDIT"
                         oTrans(nColCount).Text = sVal
                     Case "SSSPIN", "NGEPMCSPINNER"
-                        If CInt(sVal) < CInt(oTrans(nColCount).minvalue) Then
+                        If sVal = String.Empty OrElse CInt(sVal) < CInt(oTrans(nColCount).minvalue) Then
                             oTrans(nColCount).Text = CStr(oTrans(nColCount).minvalue)
                         Else
                             oTrans(nColCount).Text = sVal
