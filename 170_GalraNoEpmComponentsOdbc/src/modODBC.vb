@@ -468,7 +468,7 @@ Module modODBC
                     If s = "''" OrElse s = "'NULL'" Then
                         s = "NULL"
                     Else
-                        s = "'" & s & "'"
+                        s = "'" & sInput & "'"
                     End If
                 Case TransTypeFormat.SITMEDIT, TransTypeFormat.SILGEDIT, TransTypeFormat.siCURRNONEGA, TransTypeFormat.SICREDIT, TransTypeFormat.siFORMATS_FULL_DOLLAR, TransTypeFormat.mmFormatNumericNoSpaces99
                     s = QPTrim(FormatBase(sInput, iFormat, False))
