@@ -1351,7 +1351,7 @@ ErrorHandler:
 
       objSale.ExpMonth = CurrentEtran.ExpMonth
       objSale.ExpYear = CurrentEtran.ExpYear
-      objSale.Track1Data = CurrentEtran.TrackData.ToUpper  'needs to be capitalized. 
+      objSale.Track1Data = GetSendValue(CurrentEtran.TrackData).ToUpper  'needs to be capitalized. 
       objSale.Track2Data = String.Empty
       ' The entry method sent to the vendor depends on whether track data is present, not on the
       ' etran's CardEntryMethod, which LoadRegMerchID used to pick the merchant ID.
