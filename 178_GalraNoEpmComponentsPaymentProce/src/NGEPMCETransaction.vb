@@ -1072,6 +1072,8 @@ ErrorHandler:
         ' that mode.
         If mbNewETransaction Then
             SQLTransType = ETSQLTransTypeConstants.mmSQLTransTypeInsert
+        Else
+            SQLTransType = ETSQLTransTypeConstants.mmSQLTransTypeUpdate
         End If
 
         iCount = 1
@@ -1141,8 +1143,9 @@ ErrorHandler:
                         End If
                     Case "CardholderName"
                         sTemp2 = Nothing
-                        If .DBValue <> Nothing And Len(.DBValue) > 30 Then
-                            sTemp2 = .DBValue.Substring(0, 30)
+                        If .DBValue <> Nothing Then
+                            sTemp2 = .DBValue
+                            If Len(sTemp2) > 30 Then sTemp2 = sTemp2.Substring(0, 30)
                             'check for blank transaction id...does not apply to insert
                             If SQLTransType = ETSQLTransTypeConstants.mmSQLTransTypeInsert Then
                                 sSQL = sSQL & Properties(iCount).SQLColumn & ", "
