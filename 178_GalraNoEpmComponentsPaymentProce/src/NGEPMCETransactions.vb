@@ -276,10 +276,12 @@ hell:
             objCurrent = Nothing
 
             If mcolETransactions.Count > 0 Then
-                  ' Only Short positions and String keys are looked up here. With any other type,
-                  ' nothing is removed and the result is still True.
+                  ' Only Short and Integer positions and String keys are looked up here. With any
+                  ' other type, nothing is removed and the result is still True.
                   If VarType(vValue) = VariantType.Short Then
                         objCurrent = Me.Item(CShort(vValue))
+                  ElseIf VarType(vValue) = VariantType.Integer Then
+                        objCurrent = Me.Item(CInt(vValue))
                   ElseIf VarType(vValue) = VariantType.String Then
                         objCurrent = Me.Item(CStr(vValue))
                   End If
