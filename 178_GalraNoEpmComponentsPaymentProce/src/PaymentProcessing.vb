@@ -448,6 +448,7 @@ Public Class PaymentProcessing
 
             sAcctNbr = Trim(txtAcctNbr.Text)
             txtAcctNbr.Text = sAcctNbr
+            sAcctNbr = sAcctNbr.Replace(" ", "").Replace("-", "")
             If Len(sAcctNbr) > 0 Then
                 If IsNumeric(sAcctNbr) = True Then
                     CurrentEtran.BankAcctNbr = sAcctNbr
@@ -520,6 +521,7 @@ Public Class PaymentProcessing
             cboExpYY.CtlText = Nothing
             'update the transaction with the new information
             txtcardnbr_TextChanged(txtCardNbr, New System.EventArgs())
+            If Not CurrentEtran Is Nothing Then CurrentEtran.CardNbr = Nothing
 
         ElseIf Not vObjEtran Is Nothing And TypeOf vObjEtran Is NGEPMCETransaction Then
             'Add necessary information from the selected etran object
@@ -690,7 +692,7 @@ Public Class PaymentProcessing
     Private Sub txtBankRtNbr_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBankRtNbr.TextChanged
         With CurrentEtran
             If CurrentEtran Is Nothing Then Exit Sub
-            If Len(txtBankRtNbr.Text) > 0 And txtBankRtNbr.Text <> Nothing Then
+            If txtBankRtNbr.Text Like "#########" AndAlso ValidateBankRtNbr(txtBankRtNbr.Text) = True Then
                 .RoutingNbr = txtBankRtNbr.Text
             End If
         End With
@@ -711,8 +713,9 @@ Public Class PaymentProcessing
         Dim lItemCount As Integer
         Dim i As Integer
 
+        GetExpYearIndex = -1
         With cboExpYY
-            For i = 0 To .ListCount
+            For i = 0 To .ListCount - 1
                 .ListIndex = i
                 If sExpY = .CtlText Then
                     GetExpYearIndex = i
@@ -1146,8 +1149,8 @@ Err_Update:
                 End If
             End If
         End If
-' Reached after success, failure or error, so the controls are always re-enabled. After a
-' successful close CurrentEtran is Nothing and focus is skipped.
+' Reached after success, failure or error, so the controls are always re-enabled, the Process
+' button only with a connection. After a successful close CurrentEtran is Nothing and focus is skipped.
 Exit_Sub:
         PayMethodAccess()
         txtCardholderName.Enabled = True
@@ -1155,7 +1158,7 @@ Exit_Sub:
         cboExpMM.Enabled = True
         cboExpYY.Enabled = True
         cboCCOnFile.Enabled = True
-        cmdProcess.Enabled = True
+        cmdProcess.Enabled = ProcessEtran.IConnectionAvail
         cmdCancel.Enabled = True
         If Not CurrentEtran Is Nothing Then txtCardNbr.Focus()
         Exit Sub
@@ -1450,9 +1453,15 @@ Err_NewTrans:
                     CurrentEtran.ETProcessDate = Nothing
                 End If
             Case PayMethods.mmETCheck
-                ' Checks default to account type 0 and check type 0 each time the form fields are
-                ' set.
-                CurrentEtran.BankAcctType = 0
+                ' Checks default to check type 0 each time the form fields are set, and take the
+                ' account type shown by the buttons.
+                If optAcctType.Item(1).Checked = True Then
+                    CurrentEtran.BankAcctType = 1
+                ElseIf optAcctType.Item(2).Checked = True Then
+                    CurrentEtran.BankAcctType = 2
+                Else
+                    CurrentEtran.BankAcctType = 0
+                End If
                 CurrentEtran.CheckType = 0
                 Dim sDate As String
                 ' Expects the first ten characters to hold a four-digit year, month and day
@@ -1506,8 +1515,9 @@ ErrHandler:
     End Sub
 
     ''' <summary>
-    ''' Returns Success at once when every required property reports Dirty. Otherwise each field
-    ''' that is not Dirty, or is empty, gets a red label, and Failure is returned.
+    ''' Returns Success at once when every required property reports Dirty and every field is
+    ''' filled. Otherwise each field that is not Dirty, or is empty, gets a red label, and Failure
+    ''' is returned.
     ''' </summary>
     Private Function ValidateETransScreen() As ETReturnCodeConstants
         On Error GoTo Err_Update
@@ -1517,7 +1527,7 @@ ErrHandler:
         ' Card fields are checked when the card panel is visible, check fields otherwise.
         If pnlCardPanel.Visible Then
             'Start TFS#5777
-            If (CurrentEtran.Dirty("CardholderName")) And (CurrentEtran.Dirty("CardNbr")) And (CurrentEtran.Dirty("ExpMonth")) And (CurrentEtran.Dirty("ExpYear")) Then Return ETReturnCodeConstants.mmReturnCodeSuccess
+            If (CurrentEtran.Dirty("CardholderName")) And (CurrentEtran.Dirty("CardNbr")) And (CurrentEtran.Dirty("ExpMonth")) And (CurrentEtran.Dirty("ExpYear")) And Len(txtCardholderName.Text) > 0 And Len(txtCardNbr.Text) > 0 And Not (cboExpMM.Value = Nothing) And Not (cboExpYY.Value = Nothing) Then Return ETReturnCodeConstants.mmReturnCodeSuccess
             If (Not CurrentEtran.Dirty("CardholderName")) Or Len(txtCardholderName.Text) = 0 Then
                 lblCardHolder.ForeColor = Color.Red
                 txtCardholderName.Focus()
@@ -1532,7 +1542,7 @@ ErrHandler:
             mcMisc.ShowMessageBox("Not enough information collected.  All fields with red labels require an entry.", MsgBoxStyle.Exclamation, "")
             ValidateETransScreen = ETReturnCodeConstants.mmReturnCodeFailure
         Else
-            If (CurrentEtran.Dirty("AcctholderName")) And (CurrentEtran.Dirty("RoutingNbr")) And (CurrentEtran.Dirty("BankAcctNbr")) Then Return ETReturnCodeConstants.mmReturnCodeSuccess
+            If (CurrentEtran.Dirty("AcctholderName")) And (CurrentEtran.Dirty("RoutingNbr")) And (CurrentEtran.Dirty("BankAcctNbr")) And Len(txtAcctName.Text) > 0 And Len(txtBankRtNbr.Text) > 0 And Len(txtAcctNbr.Text) > 0 Then Return ETReturnCodeConstants.mmReturnCodeSuccess
 
             If (Not CurrentEtran.Dirty("AcctholderName")) Or Len(txtAcctName.Text) = 0 Then
                 lblAcctName.ForeColor = Color.Red
@@ -1642,6 +1652,7 @@ End_Sub:
         msLastKey = Nothing
         Exit Function
 Err_Update:
+        ParseTrackData = False
         mcMisc.MMErrorMsg(Err, TypeName(Me), "ParseTrackData")
         GoTo End_Sub
     End Function
