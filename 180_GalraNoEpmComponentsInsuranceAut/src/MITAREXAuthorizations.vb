@@ -614,7 +614,7 @@ L1:
                     .Columns = "'', auth_code_id"
                     .Where = "Where ed.practice_id = '" & mcMisc.PracticeID & "' And enc_id = '" & gsEncounterID & "' " & _
                     "And ai.practice_id = '" & mcMisc.PracticeID & "' And ai.auth_code_id in " & sAuthCodeIds & _
-                    " And right('     ' " & mcODBC.GetDBConcat & " rtrim(ed.icd9cm_code_id),5) between right('     ' " & mcODBC.GetDBConcat & " rtrim(ai.from_icd9_code_id),5) and right('     ' " & mcODBC.GetDBConcat & " rtrim(ai.to_icd9_code_id),5)"
+                    " And right('     ' " & mcODBC.GetDBConcat & " rtrim(ed.icd9cm_code_id),11) between right('     ' " & mcODBC.GetDBConcat & " rtrim(ai.from_icd9_code_id),11) and right('     ' " & mcODBC.GetDBConcat & " rtrim(ai.to_icd9_code_id),11)"
                 End With
                 iRetCode = mcMisc.Process(mcODBC.DBLoadArray(oTrans, asCPT4Idx, iLen, iRows, Nothing))
                 If UBound(asCPT4, 2) <> iRows Then
@@ -649,9 +649,14 @@ L1:
         FillAuthCpt4Array(asCPT4, iRows, sAuthCodeIds)
 
         If iRows > 0 Then
-            asSQLData = Nothing
-            lNumRows = 0
-            GoTo L0
+            ReDim asCPT4Idx(2, 0)
+            If MMRemoveAuthID(asCPT4, asCPT4Idx, asSQLData, True) Then
+                lNumRows = UBound(asSQLData, 2)
+            End If
+            If lNumRows = 0 Then
+                GoTo L0
+            End If
+            sAuthCodeIds = MMGetAuthIDString(asSQLData)
         End If
 
         With oTrans
@@ -1410,14 +1415,14 @@ L1:
         Dim iNumMaxUnits As Short = 0
         iAuthCount = 0
         For i = 1 To iNbrUsed
+            If Len(asData(4, i)) = False Then asData(4, i) = 0
+            If Len(asData(3, i)) = False Then asData(3, i) = 0
+            If Len(asData(10, i)) = False Then asData(10, i) = 0
             If asData(3, i) > 0 Then
                 iNumMaxUnits = CShort(asData(3, i))
             Else
                 iNumMaxUnits = 0
             End If
-            If Len(asData(4, i)) = False Then asData(4, i) = 0
-            If Len(asData(3, i)) = False Then asData(3, i) = 0
-            If Len(asData(10, i)) = False Then asData(10, i) = 0
             ' If max unit does not equal to 0; unit used equal 0 and max amount Used equals 0, then return authors.
             If CInt(Trim(asData(3, i))) <> 0 And CInt(Trim(asData(4, i))) = 0 And CInt(Trim(asData(10, i))) = 0 Then
                 If GetNbrAuthCodeUsed(mcMisc, mcODBC, asData(1, i), asData(2, i), ReferralFlag, "", gbEncounterChargesExist, AltClmSendAuthRef_Ret, bEncMode, iNumMaxUnits, bAuthRefSave) < CInt(Trim(asData(3, i))) Then
@@ -1537,6 +1542,7 @@ L00:
         Dim iRet As Short
         Dim iNum As Integer
         Dim oTrans As Odbc.MITAREXTransType
+        Dim bDefaultCOB As Boolean = False
 
         On Error GoTo L1
         gsPersonID = String.Empty
@@ -1546,6 +1552,7 @@ L00:
         oTrans = New Odbc.MITAREXTransType
         If String.IsNullOrEmpty(COBAuthRef) Then
             COBAuthRef = "1"
+            bDefaultCOB = True
         End If
 
         With oTrans
@@ -1579,7 +1586,7 @@ L00:
 L0:
         asData = Nothing
         oTrans = Nothing
-        COBAuthRef = Nothing
+        If bDefaultCOB Then COBAuthRef = Nothing
 
         Exit Function
 L1:
@@ -1936,6 +1943,9 @@ L1:
         iUnitModeIdx = 0
         iMaxAmtModeIdx = 0
         For i = 1 To iNum
+            If Len(asData(4, i)) = False Then asData(4, i) = 0
+            If Len(asData(3, i)) = False Then asData(3, i) = 0
+            If Len(asData(10, i)) = False Then asData(10, i) = 0
             If Not String.IsNullOrEmpty(AltClmSendAuthRef_Ret) Then
                 If asData(3, i) > 0 Then
                     iNumMaxUnits = CShort(asData(3, i))
@@ -1968,10 +1978,6 @@ L1:
                     bCheckEncPayer = False
                 End If
             End If
-
-            If Len(asData(4, i)) = False Then asData(4, i) = 0
-            If Len(asData(3, i)) = False Then asData(3, i) = 0
-            If Len(asData(10, i)) = False Then asData(10, i) = 0
 
             If CInt(Trim(asData(3, i))) <> 0 And CInt(Trim(asData(4, i))) = 0 And CInt(Trim(asData(10, i))) = 0 Then
                 'encounter level max unit mode
