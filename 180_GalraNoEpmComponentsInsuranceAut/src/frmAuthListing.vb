@@ -44,6 +44,8 @@ Friend Class frmAuthListing
     Dim pCheck As Image = New Bitmap(1, 1)
     Dim miLineItemAuthFlag As Char
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 
     ''' <summary>
     ''' The base members are set before Load runs, which uses all of them.
@@ -174,9 +176,10 @@ Friend Class frmAuthListing
     End Sub
 
     ''' <summary>
-    ''' The list handlers are detached and the list disposed on every close.
+    ''' The list handlers are detached and the list disposed when the form is disposed, not on
+    ''' close, so the same instance can be shown again.
     ''' </summary>
-    Private Sub frmAuthListing_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmAuthListing_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
         RemoveHandler lstListing.ItemDblClick, AddressOf lstListing_ItemDblClick
         RemoveHandler lstListing.MouseUp, AddressOf lstListing_MouseUp
         lstListing.Dispose()
@@ -293,7 +296,11 @@ Friend Class frmAuthListing
 
         ' The window icon is built from imgAuth, so SetupImage must have put a bitmap into it
         ' first.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgAuth.Image, Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgAuth.Image, Bitmap).GetHicon()
+        Using oIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(oIcon.Clone(), System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 
     End Sub
 
