@@ -79,19 +79,19 @@ Partial Friend Class frmAuthMaint
             .AddItem("&New...", 0, True, True, False)
             .AddItem("&Open...", 0, True, True, False)
             .AddItem("&Delete", 0, True, True, False)
-            ' Open stays disabled until the list has rows, and Delete until a row is selected.
+            ' Open and Delete stay disabled until a row is selected.
             .Item(2).Enabled = False
             .Item(3).Enabled = False
             Select Case iIndex
                 Case 0
-                    If mclstICD9.ListCount > 0 Then
+                    If mclstICD9.ListIndex > -1 Then
                         .Item(2).Enabled = True
                     End If
                     If mclstICD9.ListIndex > -1 Then
                         .Item(3).Enabled = True
                     End If
                 Case 1
-                    If mclstCPT4.ListCount > 0 Then
+                    If mclstCPT4.ListIndex > -1 Then
                         .Item(2).Enabled = True
                     End If
                     If mclstCPT4.ListIndex > -1 Then
