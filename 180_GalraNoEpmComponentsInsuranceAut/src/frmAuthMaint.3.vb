@@ -428,7 +428,7 @@ ErrorHandler:
 						If lstCPT4.ListItems.Count > 0 Then
 							.ProcedureName = "ng_Update_LineItemAuthRef"
 							.AddParmVar("pi_auth_code_id_list", GetXMLString(msAuthKey), TransTypeFormat.None)
-						ElseIf CDbl(txtNbrEncounters.Text) > 0 Then
+						ElseIf Trim(txtNbrEncounters.Text) <> vbNullString AndAlso CDbl(txtNbrEncounters.Text) > 0 Then
 							.ProcedureName = "ng_Update_EncAuthRef"
 							.AddParmVar("pi_auth_code_id", msAuthKey, TransTypeFormat.None)
 						Else
@@ -559,7 +559,7 @@ ErrorHandler:
 
     Private Sub frmAuthMaint_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Working on a copy, the Finally block writes Cancel back on every exit, including
-        ' exceptions, which are swallowed.
+        ' exceptions, which are reported and keep the form open while changes are unsaved.
         Dim Cancel As Boolean = eventArgs.Cancel
         Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
         Dim answer As Short
@@ -586,6 +586,8 @@ ErrorHandler:
             ReleaseControlsFromMemory()
 
         Catch ex As Exception
+            mcMisc.ShowMessageBox(ex.Message, VB.MsgBoxStyle.Exclamation, "")
+            If mbDirty = True Then Cancel = True
         Finally
             eventArgs.Cancel = Cancel
         End Try
