@@ -11,6 +11,8 @@ Partial Friend Class frmAuthMaint
 
 #Region "Private methods"
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     ''' <summary>
     ''' Each call changes the tab sequence, so the order of these calls decides the final tab
     ''' order; reordering them changes how focus moves.
@@ -57,7 +59,11 @@ Partial Friend Class frmAuthMaint
 
         ' Depends on imgAuth having been given its image above; moving this ahead of that
         ' setup would leave no bitmap to convert.
-        Me.Icon = Icon.FromHandle(CType(Me.imgAuth.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(Me.imgAuth.Image, Bitmap).GetHicon
+        Using tmpIcon As Icon = Icon.FromHandle(hIcon)
+            Me.Icon = CType(tmpIcon.Clone(), Icon)
+        End Using
+        DestroyIcon(hIcon)
 
         ' Display-only counts: shown in the disabled colour, not editable, and skipped when
         ' tabbing.
