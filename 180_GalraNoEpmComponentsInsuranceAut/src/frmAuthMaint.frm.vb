@@ -276,6 +276,7 @@ Partial Friend Class frmAuthMaint
 
                 For lIdx = 1 To iRows
 
+                    liUnitsLeft = 0
                     If Trim(asResult(4, lIdx)) <> vbNullString Then
 
                         'Calculate the number of units left.
