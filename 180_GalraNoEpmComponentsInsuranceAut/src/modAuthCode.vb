@@ -575,6 +575,8 @@ lDeleteAuthCodeID_Error:
                                 Else
                                     .Where = .Where & " and ((ep.cob = 1 AND c.cob1_auth_code_id = '" & oODBC.DBCheckSingleQuotes(sAuthCodeID) & "')  OR (ep.cob = 2 AND c.cob2_auth_code_id = '" & oODBC.DBCheckSingleQuotes(sAuthCodeID) & "')  OR (ep.cob = 3 AND c.cob3_auth_code_id = '" & oODBC.DBCheckSingleQuotes(sAuthCodeID) & "'))"
                                 End If
+                            Else
+                                .Where = .Where & " and ep.cob = (select min(cob) from encounter_payer where enc_id = c.source_id)"
                             End If
                         End With
 
@@ -681,7 +683,7 @@ lGetNbrUnitsUsed_Error:
 
                     For iCnt3 = 1 To iCnt2A
                         If (aResultSet2(1, iCnt3) >= sFromCPT4 And aResultSet2(1, iCnt3) <= sThruCPT4 And aResultSet2(2, iCnt3) = sRenderingID) Or (Trim(sRenderingID) = (vbNullString)) Then
-                            fFound = fFound + CShort(aResultSet2(3, iCnt3))
+                            fFound = fFound + CDbl(aResultSet2(3, iCnt3))
                         End If
                     Next iCnt3
                 Next iCnt2
