@@ -169,6 +169,7 @@ Friend Class ADOData
         ' SchemaOnly used for views, any work the procedure does is carried out.
         myReader = comm.ExecuteReader(CommandBehavior.SingleResult)
         GetProcedureColumnSchema = myReader.GetSchemaTable
+        myReader.Close()
 
     End Function
     ''' <summary>
@@ -196,7 +197,7 @@ Friend Class ADOData
                     sColumnName = row.Item(col).ToString
                     sParameter = sParameter & " ?,"
                 End If
-                If col.ColumnName = "TYPE_NAME" Then
+                If col.ColumnName = "TYPE_NAME" AndAlso row.Item("COLUMN_NAME").ToString <> "@RETURN_VALUE" Then
                     comm.Parameters.Add(New OdbcParameter(sColumnName, sTypeName))
                 End If
             Next
@@ -212,6 +213,7 @@ Friend Class ADOData
         Dim myReader As OdbcDataReader
         myReader = comm.ExecuteReader(CommandBehavior.SingleResult)
         GetProcedureColumnSchema = myReader.GetSchemaTable
+        myReader.Close()
 
     End Function
 
@@ -296,6 +298,7 @@ Friend Class ADOData
         ' SchemaOnly returns the column layout without reading any rows from the view.
         myReader = comm.ExecuteReader(CommandBehavior.SchemaOnly)
         GetViewColumnSchema = myReader.GetSchemaTable
+        myReader.Close()
 
     End Function
 
@@ -315,6 +318,7 @@ Friend Class ADOData
         Dim myReader As OdbcDataReader
         myReader = comm.ExecuteReader(CommandBehavior.SchemaOnly)
         GetViewColumnSchema = myReader.GetSchemaTable
+        myReader.Close()
 
     End Function
 
