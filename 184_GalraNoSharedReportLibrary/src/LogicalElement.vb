@@ -36,7 +36,7 @@ Public Class ZALRONIXLogicalElements
     End Sub
 
     Public Overloads Sub Insert(ByVal Key As Object, ByVal Item As ZALRONIXLogicalElement)
-        MyBase.Insert(Key, Item)
+        MyBase.Insert(IndexOf(Key), Item)
     End Sub
 
     Public Overloads Sub Insert(ByVal Index As Integer, ByVal Item As ZALRONIXLogicalElement)
@@ -137,7 +137,7 @@ Public Class NGLogicalGroups
     End Sub
 
     Public Overloads Sub Insert(ByVal Key As Object, ByVal Item As NGLogicalGroup)
-        MyBase.Insert(Key, Item)
+        MyBase.Insert(IndexOf(Key), Item)
     End Sub
 
     Public Overloads Sub Insert(ByVal Index As Integer, ByVal Item As NGLogicalGroup)
@@ -397,8 +397,8 @@ Public MustInherit Class KeyedCollectionBase
     End Property
 
     Protected Sub Remove(ByVal Item As Object)
-        Dim tmpindex As Integer = keys.IndexOfValue(IndexOf(Item))
-        keys.RemoveAt(keys.IndexOfValue(IndexOf(Item)))
+        Dim tmpindex As Integer = List.IndexOf(Item)
+        keys.RemoveAt(keys.IndexOfValue(tmpindex))
         List.Remove(Item)
         DecreaseIndexes(tmpindex)
     End Sub
@@ -421,6 +421,7 @@ Public MustInherit Class KeyedCollectionBase
     End Sub
 
     Public Function IndexOf(ByVal Key As Object) As Integer
+        If Not keys.ContainsKey(Key) Then Return -1
         Return List.IndexOf(List.Item(keys.Item(Key)))
     End Function
 
@@ -458,7 +459,7 @@ Public MustInherit Class KeyedCollectionBase
     Public Event CountChange(ByVal sender As Object, ByVal e As CountEventArgs)
 
     Public Sub New(ByVal KeyMember As String)
-        keymember = KeyMember
+        Me.keymember = KeyMember
     End Sub
 
     ''' <summary>

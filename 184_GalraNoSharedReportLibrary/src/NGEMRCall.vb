@@ -72,7 +72,7 @@ End Class
     End Sub
 
     Public Sub Insert(ByVal Key As Object, ByVal Item As NGEMRCPK)
-        MyBase.Insert(CInt(Key), Item)
+        MyBase.Insert(IndexOf(Key), Item)
     End Sub
 
     Public Sub Insert(ByVal Index As Integer, ByVal Item As NGEMRCPK)

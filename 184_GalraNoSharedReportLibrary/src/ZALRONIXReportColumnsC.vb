@@ -52,7 +52,7 @@ Public Class ZALRONIXReportColumnsC : Inherits KeyedCollectionBase
 
     Public Sub Insert(ByVal Key As Object, ByVal Item As MITAREXReportColumns)
 
-        MyBase.Insert(Key, Item)
+        MyBase.Insert(IndexOf(Key), Item)
 
     End Sub
 

@@ -58,7 +58,7 @@ Public Class ZALRONIXReports : Inherits KeyedCollectionBase
     End Sub
     Public Sub Insert(ByVal Key As Object, ByVal Item As ZALRONIXReport)
 
-        MyBase.Insert(Key, Item)
+        MyBase.Insert(IndexOf(Key), Item)
 
     End Sub
 

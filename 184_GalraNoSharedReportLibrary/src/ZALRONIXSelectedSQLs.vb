@@ -318,9 +318,7 @@ Public Class ZALRONIXSelectedSQLs
     End Sub
 
     Public Sub Insert(ByVal Key As Object, ByVal Item As ZALRONIXSelectedSQL)
-        ' CInt turns the key into a position. A non-numeric string key throws
-        ' InvalidCastException.
-        MyBase.Insert(CInt(Key), Item)
+        MyBase.Insert(IndexOf(Key), Item)
     End Sub
 
     Public Sub Insert(ByVal Index As Integer, ByVal Item As ZALRONIXSelectedSQL)

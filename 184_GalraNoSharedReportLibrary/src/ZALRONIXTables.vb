@@ -31,7 +31,7 @@
     End Sub
 
     Public Shadows Sub Insert(ByVal Key As Object, ByVal Item As ZALRONIXTable)
-        MyBase.Insert(Key, Item)
+        MyBase.Insert(IndexOf(Key), Item)
     End Sub
 
     Public Shadows Sub Insert(ByVal Index As Integer, ByVal Item As ZALRONIXTable)

@@ -33,7 +33,7 @@ Imports System.Runtime.InteropServices
     End Sub
 
     Public Shadows Sub Insert(ByVal Key As Object, ByVal Item As ZALRONIXTab)
-        MyBase.Insert(Key, Item)
+        MyBase.Insert(IndexOf(Key), Item)
     End Sub
 
     Public Shadows Sub Insert(ByVal Index As Integer, ByVal Item As ZALRONIXTab)

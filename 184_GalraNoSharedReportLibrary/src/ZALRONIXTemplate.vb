@@ -57,7 +57,7 @@ Public Class ZALRONIXColumns
     End Sub
 
     Public Sub Insert(ByVal Key As Object, ByVal Item As ZALRONIXColumn)
-        MyBase.Insert(Key, Item)
+        MyBase.Insert(IndexOf(Key), Item)
     End Sub
 
     Public Sub Insert(ByVal Index As Integer, ByVal Item As ZALRONIXColumn)
@@ -378,7 +378,7 @@ Public Class ZALRONIXPractices
     End Sub
 
     Public Sub Insert(ByVal Key As Object, ByVal Item As ZALRONIXPractice)
-        MyBase.Insert(Key, Item)
+        MyBase.Insert(IndexOf(Key), Item)
     End Sub
 
     Public Sub Insert(ByVal Index As Integer, ByVal Item As ZALRONIXPractice)

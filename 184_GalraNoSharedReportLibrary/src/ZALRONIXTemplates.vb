@@ -39,7 +39,7 @@ Public Class ZALRONIXTemplates
     End Sub
 
     Public Sub Insert(Key As Object, Item As ZALRONIXTemplate)
-        MyBase.Insert(Key, Item)
+        MyBase.Insert(IndexOf(Key), Item)
     End Sub
 
     Public Sub Insert(Index As Integer, Item As ZALRONIXTemplate)
