@@ -45,10 +45,10 @@ Public Class ReportLibraryException
                 End If
             End If
 
-            ' Source and Message are read from objException, so a Nothing innerException fails
-            ' here and goes to the Catch.
-            sData = CStr(Now) & " " & My.Application.Info.AssemblyName & "  " & "Version: " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision & " * Source: " & objException.Source _
-                    & " * Custom Error Message: " & errorMessage & " * Original Error Message: " & objException.Message
+            ' Source and Message are read from objException when it is given; a Nothing
+            ' innerException leaves them empty.
+            sData = CStr(Now) & " " & My.Application.Info.AssemblyName & "  " & "Version: " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision & " * Source: " & If(objException IsNot Nothing, objException.Source, String.Empty) _
+                    & " * Custom Error Message: " & errorMessage & " * Original Error Message: " & If(objException IsNot Nothing, objException.Message, String.Empty)
 
             oQueueMsg = New QueueMsg(sData)
             oQueueMsg.dateTime = Nothing
