@@ -704,8 +704,12 @@ ErrHandler:
         If BetweenValue Is Nothing Or BetweenValue = String.Empty Then
             Return False
         Else
-            ValueFrom = BetweenValue.Substring(0, BetweenValue.IndexOf("-") - 1)
-            ValueTo = BetweenValue.Substring(BetweenValue.IndexOf("-") + 2)
+            Dim iDash As Integer = BetweenValue.IndexOf("-", 1)
+            If iDash < 1 Then
+                Return False
+            End If
+            ValueFrom = BetweenValue.Substring(0, iDash - 1)
+            ValueTo = BetweenValue.Substring(iDash + 2)
         End If
 
         Return True
