@@ -319,7 +319,7 @@ Public Class ZALRONIXColumn
                             SQLWhere = " ltrim(rtrim(" & sCheckColumn & ")) = '" & objUtility.CheckSingleQuotes(msFieldValue) & "'"
                         End If
                     Else
-                        SQLWhere = msColumnName & " = " & objUtility.CheckSingleQuotes(msFieldValue)
+                        SQLWhere = msColumnName & " = '" & objUtility.CheckSingleQuotes(msFieldValue) & "'"
                     End If
                 Case FieldFilter.NotEquals_Filter
                     If meFieldType = FieldType.Text_Field Then
@@ -332,7 +332,7 @@ Public Class ZALRONIXColumn
                             SQLWhere = " ltrim(rtrim(" & sCheckColumn & ")) <> '" & objUtility.CheckSingleQuotes(msFieldValue) & "'"
                         End If
                     Else
-                        SQLWhere = msColumnName & " <> " & objUtility.CheckSingleQuotes(msFieldValue)
+                        SQLWhere = msColumnName & " <> '" & objUtility.CheckSingleQuotes(msFieldValue) & "'"
                     End If
                 Case FieldFilter.GreaterThan_Filter, FieldFilter.Like_Filter
                     If meFieldType = FieldType.Text_Field Then
@@ -373,8 +373,8 @@ Public Class ZALRONIXColumn
                 Case FieldFilter.LessThanEqual_Filter
                     SQLWhere = SQLWhere & " isnull(convert(numeric, LTRIM(RTrim(" & sCheckColumn & "))),0) <= " & Convert.ToDecimal(msFieldValue)
                 Case FieldFilter.Between_Filter
-                    SQLWhere = SQLWhere & " isnull(convert(numeric, LTRIM(RTrim(" & sCheckColumn & "))),0) >= " & Convert.ToDecimal(msFieldValue)
-                    SQLWhere = SQLWhere & " AND isnull(convert(numeric, LTRIM(RTrim(" & sCheckColumn & "))),0) <= " & Convert.ToDecimal(msFieldValue)
+                    SQLWhere = SQLWhere & " isnull(convert(numeric, LTRIM(RTrim(" & sCheckColumn & "))),0) >= " & Convert.ToDecimal(msFieldValueFrom)
+                    SQLWhere = SQLWhere & " AND isnull(convert(numeric, LTRIM(RTrim(" & sCheckColumn & "))),0) <= " & Convert.ToDecimal(msFieldValueTo)
                 Case Else
                     SQLWhere = String.Empty
             End Select
@@ -405,7 +405,7 @@ Public Class ZALRONIXColumn
                     SQLWhere = String.Empty
                 Case FieldFilterDate.On_Filter
                     If (msTableName = "lab_nor" Or msTableName = "imm_nor" Or ((LCase(msTableName) = "providers")) Or LCase(msColumnName) = "create_timestamp") And msFieldValue <> "" Then
-                        SQLWhere = sAppendAlias & (msColumnName) & " >= " & "'" & sValue & " 0:00:01 AM' AND "
+                        SQLWhere = sAppendAlias & (msColumnName) & " >= " & "'" & sValue & " 0:00:00 AM' AND "
                         SQLWhere = SQLWhere & sAppendAlias & (msColumnName) & " <= " & "'" & sValue & " 11:59:59 PM'"
                     ElseIf msColumnName = "expiration_date" Then
                         SQLWhere = " right(ltrim(rtrim(pm." & msColumnName & ")),4) + left(ltrim(rtrim(pm." & msColumnName & ")),2)"
@@ -416,7 +416,7 @@ Public Class ZALRONIXColumn
 
                 Case FieldFilterDate.NotOn_Filter
                     If (msTableName = "lab_nor" Or msTableName = "imm_nor" Or ((LCase(msTableName) = "providers")) Or LCase(msColumnName) = "create_timestamp") And msFieldValue <> "" Then
-                        SQLWhere = sAppendAlias & (msColumnName) & " <= " & "'" & sValue & " 0:00:01 AM' OR "
+                        SQLWhere = sAppendAlias & (msColumnName) & " < " & "'" & sValue & " 0:00:00 AM' OR "
                         SQLWhere = SQLWhere & sAppendAlias & (msColumnName) & " >= " & "'" & sValue & " 11:59:59 PM'"
                     ElseIf msColumnName = "expiration_date" Then
                         SQLWhere = " right(ltrim(rtrim(pm." & msColumnName & ")),4) + left(ltrim(rtrim(pm." & msColumnName & ")),2)"
@@ -436,7 +436,7 @@ Public Class ZALRONIXColumn
                     End If
                 Case FieldFilterDate.Before_Filter
                     If (msTableName = "lab_nor" Or msTableName = "imm_nor" Or LCase(msColumnName) = "create_timestamp") And msFieldValue <> "" Then
-                        SQLWhere = sAppendAlias & (msColumnName) & " < " & "'" & sValue & " 0:00:01 AM'"
+                        SQLWhere = sAppendAlias & (msColumnName) & " < " & "'" & sValue & " 0:00:00 AM'"
                     ElseIf msColumnName = "expiration_date" Then
                         SQLWhere = " right(ltrim(rtrim(pm." & msColumnName & ")),4) + left(ltrim(rtrim(pm." & msColumnName & ")),2)"
                         SQLWhere = SQLWhere & " < " & "'" & sValue & "'"
@@ -445,7 +445,7 @@ Public Class ZALRONIXColumn
                     End If
                 Case FieldFilterDate.OnOrAfter_Filter
                     If (msTableName = "lab_nor" Or msTableName = "imm_nor" Or ((LCase(msTableName) = "providers")) Or LCase(msColumnName) = "create_timestamp") And msFieldValue <> "" Then
-                        SQLWhere = sAppendAlias & (msColumnName) & " >= " & "'" & sValue & " 0:00:01 AM'"
+                        SQLWhere = sAppendAlias & (msColumnName) & " >= " & "'" & sValue & " 0:00:00 AM'"
                     ElseIf msColumnName = "expiration_date" Then
                         SQLWhere = " right(ltrim(rtrim(pm." & msColumnName & ")),4) + left(ltrim(rtrim(pm." & msColumnName & ")),2)"
                         SQLWhere = SQLWhere & " >= " & "'" & sValue & "'"
@@ -482,7 +482,7 @@ Public Class ZALRONIXColumn
                     Dim sValueFrom As String = objUtility.CheckSingleQuotes(If(msFieldValueFrom, String.Empty))
                     Dim sValueTo As String = objUtility.CheckSingleQuotes(If(msFieldValueTo, String.Empty))
                     If ((msTableName = "lab_nor") Or (LCase(msTableName) = "providers") Or LCase(msColumnName) = "create_timestamp") And msFieldValueFrom <> "" And msFieldValueTo <> "" Then
-                        SQLWhere = sAppendAlias & (msColumnName) & " >= " & "'" & sValueFrom & " 0:00:01 AM' AND "
+                        SQLWhere = sAppendAlias & (msColumnName) & " >= " & "'" & sValueFrom & " 0:00:00 AM' AND "
                         SQLWhere = SQLWhere & sAppendAlias & (msColumnName) & " <= " & "'" & sValueTo & " 11:59:59 PM'"
                     ElseIf msColumnName = "expiration_date" Then
                         SQLWhere = " right(ltrim(rtrim(pm." & msColumnName & ")),4) + left(ltrim(rtrim(pm." & msColumnName & ")),2)"
@@ -490,7 +490,7 @@ Public Class ZALRONIXColumn
                         SQLWhere = SQLWhere & " right(ltrim(rtrim(pm." & msColumnName & ")),4) + left(ltrim(rtrim(pm." & msColumnName & ")),2)"
                         SQLWhere = SQLWhere & " <= " & "'" & sValueTo & "'"
                     ElseIf msColumnName = "order_date" And msTableName = "imm_nor" Then
-                        SQLWhere = sAppendAlias & "create_timestamp" & " >= " & "'" & sValueFrom & " 0:00:01 AM' AND "
+                        SQLWhere = sAppendAlias & "create_timestamp" & " >= " & "'" & sValueFrom & " 0:00:00 AM' AND "
                         SQLWhere = SQLWhere & sAppendAlias & "create_timestamp" & " <= " & "'" & sValueTo & " 11:59:59 PM'"
                     ElseIf (msTableName = "patient_medication" Or msTableName = "patient_procedure" Or msTableName = "patient_diagnosis") Then
                         SQLWhere = (msColumnName) & " >= " & "'" & sValueFrom & "' AND "
@@ -525,6 +525,8 @@ Public Class ZALRONIXColumn
                 Case FieldFilter.Between_Filter
                     SQLWhere = SQLWhere & "{fn Year(({fn CURDATE( )} - {fn convert(date_of_birth,SQL_DATE)}))}-1900 >= " & CDbl(msFieldValueFrom)
                     SQLWhere = SQLWhere & " AND {fn Year(({fn CURDATE( )} - {fn convert(date_of_birth,SQL_DATE)}))}-1900 <= " & CDbl(msFieldValueTo)
+                Case Else
+                    SQLWhere = String.Empty
             End Select
         End If
     End Function
@@ -753,9 +755,9 @@ Public Class ZALRONIXColumn
                     Case "Contains"
                         Output = 11
                     Case "IN"
-                        Output = 7
+                        Output = 9
                     Case "NOT IN"
-                        Output = 8
+                        Output = 10
                 End Select
             Case FieldType.Date_Field, FieldType.DateTime_Field
                 Select Case FieldFilterValue
