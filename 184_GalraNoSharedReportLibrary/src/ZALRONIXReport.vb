@@ -625,6 +625,8 @@ Error_Renamed:
 
 		Err.Source = "ZALRONIXReport.Load_Practices"
 		WriteErrorLog(Err, "")
+		If Not rdData Is Nothing Then rdData.Close()
+		If Not cnnPractice Is Nothing Then cnnPractice.Close()
 		
 		Resume error_exit
 	End Sub
@@ -2139,27 +2141,27 @@ Error_Renamed:
 					' a column can appear twice under the same Name.
 					If col.ColumnName = "sex" And col.SQL.Length > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "zip" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "ethnicity" And col.SQL.Length > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "patient_status_id" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "contact_pref_id" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 				Next col
@@ -2183,12 +2185,12 @@ Error_Renamed:
 				For	Each col In .Columns
 					If col.ColumnName = "severity_description" And col.SQL.Length > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "status_description" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 				Next col
@@ -2214,12 +2216,12 @@ Error_Renamed:
 				For	Each col In .Columns
 					If col.ColumnName = "clinical_status_id" And col.SQL.Length > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "resolved_by" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "user_data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 				Next col
@@ -2243,22 +2245,22 @@ Error_Renamed:
 				For	Each col In .Columns
 					If col.ColumnName = "provider_description" And col.SQL.Length > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "description")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "modifier_description" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "diagnosis_code" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "payer_name" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 				Next col
@@ -2311,22 +2313,22 @@ Error_Renamed:
 				For	Each col In .Columns
 					If col.ColumnName = "provider_description" And col.SQL.Length > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "prov_data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "dea_id" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "location_name" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "diagnosis_code" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 				Next col
@@ -2348,40 +2350,40 @@ Error_Renamed:
 				For	Each col In .Columns
 					If col.ColumnName = "lab_id" And col.SQL.Length > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "ordering_provider" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "description")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "provider_description" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "description")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "external_system_name" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 
 					If col.ColumnName = "vaccine_desc" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 
 					If col.ColumnName = "vfc_desc" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 
 					If col.ColumnName = "administer_by" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "user_data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 
@@ -2403,17 +2405,17 @@ Error_Renamed:
 				For	Each col In .Columns
 					If col.ColumnName = "rendering_provider_id" And col.SQL.Length > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "prov_data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "refer_provider_id" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "prov_data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 					If col.ColumnName = "location_id" And Len(col.SQL) > 0 Then
 						strStatus = objReportDB.LoadSQLResult(col.SQL, "data")
-						strLegend = strStatus
+						strLegend = ConvertXMLCharacters(strStatus)
 						sb.Append("<Filter><Name>" & col.ColumnName.ToString & "</Name>").Append("<Value>" & strLegend & "</Value>").Append("</Filter>")
 					End If
 				Next col
@@ -2425,7 +2427,7 @@ Error_Renamed:
 		' Template filters are read from the report column array starting at 1, because slot 0 is
 		' unused. The section is opened on the first qualifying column and closed after the loop
 		' only if it was opened, so an empty Template section is never written.
-		For i = 1 To Columns.GetLength(0) - 1
+		For i = 1 To mobjUtility.GetUpper(macColumns)
 			If LCase(Columns(i).TabName) = "template" Then
 				' A template column counts as filtered when it has an operator code or any filter
 				' text.
@@ -2439,7 +2441,7 @@ Error_Renamed:
 					' The operator comes from ColumnFilterExp by FieldFilter code, not by data
 					' type. Operator and filter text are joined with no separator, so "=" and F
 					' give "=F".
-					sb.Append("<Value>" & ConvertXMLCharacters(ColumnFilterExp(Columns(i).FilterExp))).Append(Columns(i).FilterData & "</Value>")
+					sb.Append("<Value>" & ConvertXMLCharacters(ColumnFilterExp(Columns(i).FilterExp))).Append(ConvertXMLCharacters(Columns(i).FilterData) & "</Value>")
 					sb.Append("</Filter>")
 				End If
 			End If
@@ -2506,7 +2508,7 @@ Error_Renamed:
 					' The query result is also stored on the entry as SQLResult. Calling this
 					' method therefore changes the SelectedSQLs passed in.
 					objSQL.SQLResult = objRptDB.LoadSQLResult(objSQL.SQL, strFilterField)
-					strCodeResults &= "<Codes>" & objSQL.SQLResult & "</Codes>"
+					strCodeResults &= "<Codes>" & ConvertXMLCharacters(objSQL.SQLResult) & "</Codes>"
 				End If
 				'Define date settings
 				If objSQL.PatientHaveHad Then
@@ -2584,8 +2586,11 @@ Error_Renamed:
             strCodeResults &= "</SubSections>"
 
         Catch
+			Err.Source = "ZALRONIXReport.ReportFilterDefinition"
+			WriteErrorLog(Err, "")
+			strCodeResults = String.Empty
 		End Try
-		' Any exception is swallowed, and whatever text was built up to that point is returned.
+		' Any exception is logged, and an empty string is returned.
 		ReportFilterDefinition = strCodeResults
 	End Function
 	
@@ -2624,7 +2629,7 @@ Error_Renamed:
 					Dim objRptDB As New ZALRONIXReportDB
 					Dim strCodeResults1 As String = Nothing
 					strCodeResults1 = objRptDB.LoadSQLResult(.TabSQL, strFilterField)
-					strCodeResults &= "<Codes>" & strCodeResults1 & "</Codes>"
+					strCodeResults &= "<Codes>" & ConvertXMLCharacters(strCodeResults1) & "</Codes>"
 				End If
 				'Added for Laboratory Cross-Ref Search.
 				If strTabName = "Laboratory" Then
@@ -2634,7 +2639,7 @@ Error_Renamed:
 						Dim objRptDB As New ZALRONIXReportDB
 						Dim strCodeResults2 As String = Nothing
 						strCodeResults2 = objRptDB.LoadSQLResult(.TabSQL_XREF, strFilterField)
-						strCodeResults &= "<Codes>" & strCodeResults2 & "</Codes>"
+						strCodeResults &= "<Codes>" & ConvertXMLCharacters(strCodeResults2) & "</Codes>"
 					End If
 				End If
 
@@ -2686,9 +2691,12 @@ Error_Renamed:
 			strCodeResults &= "</SubSection></SubSections>"
 
 		Catch
+			Err.Source = "ZALRONIXReport.ReportFilterDefinitionTab"
+			WriteErrorLog(Err, "")
+			strCodeResults = String.Empty
 		End Try
 
-		' Errors caught above are dropped, and the partly built text is returned.
+		' Errors caught above are logged, and an empty string is returned.
 		ReportFilterDefinitionTab = strCodeResults
 
 	End Function
