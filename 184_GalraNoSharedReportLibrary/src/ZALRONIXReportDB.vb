@@ -35,6 +35,7 @@ Public Class ZALRONIXReportDB
     ''' </summary>
     Public Sub ReadDB(ByRef objReport As Object, ByVal ReportID As String, ByVal PracticeID As String)
         On Error GoTo UseDefaultHandler
+        m_blnXmlReport = False
         Dim ayReportData() As Byte = Nothing
         Dim sQuery As String = ""
         Dim strXml As String = ""
@@ -160,7 +161,7 @@ ExitHere:
 
             WriteDB = True
         Catch ex As Exception
-            Trans.Rollback()
+            If Trans IsNot Nothing Then Trans.Rollback()
         Finally
             If Not IsNothing(Conn) Then
                 If Not Conn.State = ConnectionState.Closed Then
@@ -353,7 +354,7 @@ ExitHere:
             Trans.Commit()
 
         Catch ex As Exception
-            Trans.Rollback()
+            If Trans IsNot Nothing Then Trans.Rollback()
             Throw ex
         Finally
         End Try
@@ -394,6 +395,7 @@ ExitHere:
             End Using
         End If
 
+        LoadSQLResult = sResult
 
         On Error GoTo 0
         Exit Function
