@@ -768,10 +768,10 @@ Imports System.Runtime.InteropServices
         Next
 
         If Len(TabSQL) > 0 Then
-            TabFilterSQLWhere = TabFilterSQLWhere & " AND " & TabSQL.Replace("<SQL>", " ")
+            TabFilterSQLWhere = TabFilterSQLWhere & " AND " & TabSQL.Replace("<SQL>", " ").Replace("</SQL>", " ")
         End If
         If Len(TabSQL_Exclude) > 0 Then
-            TabFilterSQLWhere = TabFilterSQLWhere & " AND " & TabSQL_Exclude.Replace("<SQL>", " ")
+            TabFilterSQLWhere = TabFilterSQLWhere & " AND " & TabSQL_Exclude.Replace("<SQL>", " ").Replace("</SQL>", " ")
         End If
 
     End Function
