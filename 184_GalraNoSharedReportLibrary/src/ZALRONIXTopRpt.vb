@@ -326,7 +326,7 @@ Public Class ZALRONIXTopRpt
     End Function
 
     Public Function SavePatientReportEMR(ByVal ReportID As String) As Boolean
-        modPatient.SavePatientReport(ReportID)
+        SavePatientReportEMR = modPatient.SavePatientReport(ReportID)
     End Function
 
     Public Function CheckADOConnectionEMR() As Boolean
