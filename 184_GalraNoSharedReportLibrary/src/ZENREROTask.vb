@@ -392,9 +392,11 @@ ErrHandler:
             gsReportID = mobjUtility.RemoveBraces(ReportID)
             gcTopReport = Nothing
             gbPatientAll = True
+        Else
+            Return Nothing
         End If
-        ' The connection string and the read are not inside the parameter check. They run even
-        ' when that check shows its message and returns False.
+        ' The connection string and the read run only when the parameter check returns True;
+        ' otherwise the function returns Nothing after that check shows its message.
         gsADOConnString = ConnString
         ReadPatientReport(gsReportID)
         Return gcTopReport
@@ -466,6 +468,7 @@ ErrHandler:
             mbDBConnect = InitODBC(msDSN, msUID, msPWD)
             If mbDBConnect = False Then
                 MsgBox("Internal coding error." & vbCrLf & "A valid database connection could not " & "be made.", MsgBoxStyle.Exclamation)
+                gobjODBC = Nothing
                 Return bStatus
             End If
         End If
