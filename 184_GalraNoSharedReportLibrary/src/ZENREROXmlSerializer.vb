@@ -30,6 +30,7 @@ Imports System.Windows.Forms
 	Private m_oSaxWriter As MSXML2.MXXMLWriter
 	Private m_oSaxReader As MSXML2.SAXXMLReader
 	Private m_sCurrentNode As String
+	Private m_sNodeText As String
 	Private m_strCollectionAddMethod As String 
 	Public XMLString As String
 	
@@ -76,6 +77,7 @@ Imports System.Windows.Forms
 
         Dim bHandled As Boolean
         Dim strTrace As String = "CurrentObject: " & m_sCurrentObject
+        m_sNodeText = m_sNodeText & strChars
         ' Text is applied only inside a property element. It is not applied to the open object's
         ' own element or to whitespace-only text.
         If (m_sCurrentObject <> m_sCurrentNode) And _
@@ -91,13 +93,13 @@ Imports System.Windows.Forms
             ' These element names map to properties with a _Renamed suffix. TemplateType maps this
             ' way only under NGEMRCREPORT.
             If m_sCurrentNode.ToUpper = "FIELDFILTER" Then
-                LetProperty(m_cObjects(m_cObjects.Count), "FieldFilter_Renamed", strChars)
+                LetProperty(m_cObjects(m_cObjects.Count), "FieldFilter_Renamed", m_sNodeText)
             ElseIf m_sCurrentNode.ToUpper = "FIELDFILTERDATE" Then
-                LetProperty(m_cObjects(m_cObjects.Count), "FieldFilterDate_Renamed", strChars)
+                LetProperty(m_cObjects(m_cObjects.Count), "FieldFilterDate_Renamed", m_sNodeText)
             ElseIf m_sCurrentNode.ToUpper = "TEMPLATETYPE" And m_sCurrentObject.ToUpper = "NGEMRCREPORT" Then
-                LetProperty(m_cObjects(m_cObjects.Count), "TemplateType_Renamed", strChars)
+                LetProperty(m_cObjects(m_cObjects.Count), "TemplateType_Renamed", m_sNodeText)
             Else
-                LetProperty(m_cObjects(m_cObjects.Count), m_sCurrentNode, strChars)
+                LetProperty(m_cObjects(m_cObjects.Count), m_sCurrentNode, m_sNodeText)
             End If
         End If
 L0:
@@ -198,6 +200,7 @@ L1:
         End If
 
         m_sCurrentNode = strLocalName
+        m_sNodeText = ""
         With oAttributes
             For i = 0 To .length - 1
                 ' These attributes are the ones SerializeObject writes.
@@ -247,7 +250,7 @@ L1:
     End Sub
 
     Private Sub MSXML2_IVBSAXErrorHandler_error(ByVal oLocator As MSXML2.IVBSAXLocator, ByRef strErrorMessage As String, ByVal nErrorCode As Integer) Implements MSXML2.IVBSAXErrorHandler.error
-        On Error GoTo L1
+        On Error GoTo 0
 
         Dim bHandled As Boolean
         Dim strTrace As String = "CurrentObject: " & m_sCurrentObject
@@ -337,8 +340,8 @@ L0:
     End Function
 
     ''' <summary>
-    ''' Reads a property and escapes XML characters. Properties holding SQL or XML are returned
-    ''' unescaped. For an object value without a string conversion, CStr raises and the function
+    ''' Reads a property and escapes XML characters. Properties holding SQL or XML have only the
+    ''' ampersand escaped. For an object value without a string conversion, CStr raises and the function
     ''' returns False. SerializeObject then falls through to GetObjectProperty.
     ''' </summary>
     Private Function GetProperty(ByVal oSourceObject As Object, ByVal sName As String, ByRef vValue As Object) As Boolean
@@ -354,6 +357,8 @@ L0:
            sTemp <> "TABSQL" And _
            sTemp <> "TABXML" Then
             vValue = ConvertCharacters(CStr(vValue))
+        Else
+            vValue = Replace(CStr(vValue), "&", "&amp;")
         End If
 
         GetProperty = True
@@ -376,13 +381,13 @@ L0:
         ' Keys arrive through the add method, so a Key element is not set again.
         If LCase(sName) = "key" Then Return True
 
-        ' Only the exact text "True" or "False" becomes a Boolean. PracticeID is passed as text.
-        ' Other numeric text goes through Val, so "007" is set as 7.
+        ' Only the exact text "True" or "False" becomes a Boolean. PracticeID and properties declared
+        ' as String are passed as text. Other numeric text goes through Val, so "007" is set as 7.
         If vValue = "True" Or vValue = "False" Then
             Dim bValue As Boolean
             bValue = IIf(vValue = "True", True, False)
             CallByName(oSourceObject, sName, CallType.Set, bValue)
-        ElseIf sName.ToLower = "practiceid" Then
+        ElseIf sName.ToLower = "practiceid" OrElse oSourceObject.GetType().GetProperty(sName, Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase).PropertyType Is GetType(String) Then
             CallByName(oSourceObject, sName, CallType.Set, vValue)
         Else
             CallByName(oSourceObject, sName, CallType.Set, IIf(IsNumeric(vValue), Val(vValue), vValue))
