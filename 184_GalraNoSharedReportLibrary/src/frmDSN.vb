@@ -12,6 +12,7 @@ Friend Class frmDSN
 	
     Private Declare Function SQLDataSources Lib "ODBC32.DLL" (ByVal hEnv As Integer, ByVal fDirection As Short, ByVal szDSN As String, ByVal cbDSNMax As Short, ByRef pcbDSN As Short, ByVal szDescription As String, ByVal cbDescriptionMax As Short, ByRef pcbDescription As Short) As Short
     Private Declare Function SQLAllocEnv Lib "ODBC32.DLL" (ByRef env As Integer) As Short
+    Private Declare Function SQLFreeEnv Lib "ODBC32.DLL" (ByVal env As Integer) As Short
 	
 	
 	Private Sub GetDSNs()
@@ -48,6 +49,7 @@ Friend Class frmDSN
 					cboDSNList.Items.Add(MyStr)
 				End If
 			Loop 
+			SQLFreeEnv(hEnv)
 			
 		End If
 		
