@@ -251,6 +251,7 @@ Friend Class frmMinMax
         ' back empty.
         msFromDate = lsStartDate
         msToDate = lsEndDate
+        mbCancel = False
 
         Me.Close()
 
@@ -259,8 +260,8 @@ Friend Class frmMinMax
     Private Sub frmMinMax_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         ' This is reset on each load, so the form can be reused. Closing with the title-bar button
-        ' leaves Cancel False and the values as they were set.
-        mbCancel = False
+        ' leaves Cancel True and the values as they were set.
+        mbCancel = True
         ' The combo lists are filled here, so this must run before any SelectedIndex assignment
         ' below.
         SetupControls()
