@@ -18,7 +18,7 @@ Partial Friend Class frmReportFilter
             ' three characters. "1-2" is not parsed, so min and max start empty; "1 - 2" is
             ' parsed.
             If sStr.Contains("-") AndAlso sStr.Length > 3 Then
-                Call mobjUtility.ParseBetweenValue(txtObservValue(0).Text, sMin, sMax)
+                Call mobjUtility.ParseBetweenValue(sStr, sMin, sMax)
             End If
             SetMinMaxValue(objComboBox, ValueDataType.MinMaxNumeric, sMin, sMax, False, 0, 0, 0, CType(1, GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns.DateType), 0, 0, False, False)
             ' The box is written only when both ends come back. For example, "5" and "10" give "5
@@ -149,6 +149,9 @@ Partial Friend Class frmReportFilter
                         ' so the visibility lines below read 0, not 7.
                         cboMFilter(6).SelectedIndex = 0
                     End If
+                Else
+                    msMStartDateFrom = String.Empty
+                    msMStartDateTo = String.Empty
                 End If
                 ' Visibility is taken from the index after any fallback above. The date box and
                 ' the from/to labels are never shown together.
@@ -168,8 +171,8 @@ Partial Friend Class frmReportFilter
                     End If
                 Else
                     ' Leaving option 7 drops the stored range, so the next SetMinMaxValue call for
-                    ' this row gets empty strings. Row 6 has no such branch, so its stored start
-                    ' range is kept after a switch away from option 7.
+                    ' this row gets empty strings. Row 6 drops its stored start range in the
+                    ' same way.
                     msMStopDateFrom = String.Empty
                     msMStopDateTo = String.Empty
                 End If
@@ -389,14 +392,14 @@ Partial Friend Class frmReportFilter
 
     End Sub
     Private Sub ClearProcedureFilter(ControlIndex As Short)
-        ' Only row 0 resets its combo here. For the other rows the comparison chosen in cboPFilter
-        ' is left as it is, and only the value is emptied.
+        ' Each row resets its combo in cboPFilter to option 0, and its value is emptied.
         Dim ctlindex As Short = ControlIndex
 		Select Case ctlindex
 			Case 0 'txtPServiceDescription
 				cboPFilter(0).SelectedIndex = 0
                 txtPServiceDescription.Text = String.Empty
 			Case 1
+                cboPFilter(1).SelectedIndex = 0
                 lblPServiceDateFrom.Text = msPServiceDateFrom
                 lblPServiceDateTo.Text = msPServiceDateTo
                 msPServiceDateFrom = String.Empty
@@ -406,6 +409,7 @@ Partial Friend Class frmReportFilter
                 lblPServiceDateTo.Visible = cboPFilter(1).SelectedIndex = 7
                 txtPServiceDate.CtlText = String.Empty
             Case 2
+                cboPFilter(2).SelectedIndex = 0
                 lblPDateResolvedFrom.Text = msPDateResolvedFrom
                 lblPDateResolvedTo.Text = msPDateResolvedTo
                 msPDateResolvedFrom = String.Empty
@@ -416,10 +420,13 @@ Partial Friend Class frmReportFilter
                 txtPDateResolved.CtlText = String.Empty
 
 			Case 3 'txtPServicePlace
+                cboPFilter(3).SelectedIndex = 0
                 txtPServicePlace.Text = String.Empty
             Case 4 'txtPServiceNote
+                cboPFilter(4).SelectedIndex = 0
                 txtPServiceNote.Text = String.Empty
             Case 5 'txtPAmount
+                cboPFilter(5).SelectedIndex = 0
                 txtPAmount.Text = String.Empty
 
         End Select
