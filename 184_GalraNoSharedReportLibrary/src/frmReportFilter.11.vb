@@ -381,8 +381,10 @@ Partial Friend Class frmReportFilter
 		If IsInitializing Then
 			Return
 		End If
-		' There is no mbLoading check here, so a change while loading also sets mbDirty and
-		' mbFilter.
+		' Loading a saved filter must not mark the report dirty.
+		If mbLoading Then
+			Exit Sub
+		End If
 		mbDirty = True
 		mbFilter = True
 	End Sub
