@@ -240,7 +240,7 @@ ERROR_HANDLER:
             If i <> Index Then
                 If NewString.ToLower.Trim = mclstColumns.TextMatrix(i, 3).ToLower.Trim Then
                     mclstColumns.CellText(Index, 3) = mclstColumns.TextMatrix(Index, 2)
-                    macColumns(i).ColumnName = mclstColumns.TextMatrix(Index, 2)
+                    macColumns(CShort(mclstColumns.TextMatrix(Index, 0))).ColumnName = mclstColumns.TextMatrix(Index, 2)
                     MessageBox.Show("The column name already exists!", "GalraNo Report Server",
                                     MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Cancel = True
@@ -652,6 +652,7 @@ ExitSub:
                     ' With no name given, the type falls back to detail. This re-raises this
                     ' handler with index 0, which re-enables the tabs and buttons.
                     optReportType(0).Checked = True
+                    Exit Sub
                 End If
                 ' The sort and totals tabs are unavailable for summary reports.
                 tabFilter.set_TabEnabled(2, False)
