@@ -228,10 +228,10 @@ ErrorHandler:
             Else
 
                 For Idx = .Items.Count - 1 To 0 Step -1
-                    ' Removes every field whose key contains this template's key (the "K<id>"
-                    ' prefix added in LoadTableFields). The loop runs backwards so RemoveAt does
+                    ' Removes every field whose key starts with this template's key and a dot
+                    ' (the "K<id>" prefix added in LoadTableFields). The loop runs backwards so RemoveAt does
                     ' not shift items that have not been visited yet.
-                    If InStr(1, .Items(Idx).Name, Item.Name) > 0 Then
+                    If .Items(Idx).Name.StartsWith(Item.Name & ".") Then
                         .Items.RemoveAt(Idx)
                     End If
                 Next Idx
@@ -245,7 +245,9 @@ ExitRoutine:
 
 ErrorHandler:
         Err.Source = "frmReportFilter.LoadTableFields"
+        Call DisplayError(Err)
         Call WriteErrorLog(Err, "")
+        lstReportFields.EndUpdate()
         Resume ExitRoutine
 
     End Sub
@@ -266,8 +268,8 @@ ErrorHandler:
         Dim sListFieldName As String
 
 		If Not gcReport Is Nothing Then
-			For Idx = 1 To gcReport.Templates.Count
-				' Templates are read from 1 to Count while list items are indexed from 0. Changing
+			For Idx = 0 To gcReport.Templates.Count - 1
+				' Templates and list items are both indexed from 0. Changing
 				' either base changes which list row a saved template is matched with.
 				gcReport.Templates.Item(Idx).Selected = lstTemplate.Items(Idx).Checked
 				If gcReport.Templates.Item(Idx).Selected Then
