@@ -269,7 +269,7 @@ ErrorHandler:
             ' values.
             meDateType = .ColumnDateType
             eDateType = .ColumnDateType
-            If .Cancel Then Exit Sub
+            If .Cancel Then GoTo ExitHandler
 
             ' Every output is cleared first, so any combination the branches below do not handle
             ' returns empty strings and zeros.
@@ -322,6 +322,7 @@ ErrorHandler:
         End With
 
 ExitHandler:
+        If oFrmMinMax IsNot Nothing Then oFrmMinMax.Dispose()
         oFrmMinMax = Nothing
         Exit Sub
 
