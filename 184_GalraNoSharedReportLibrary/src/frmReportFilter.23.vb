@@ -192,7 +192,7 @@ ErrHandler:
         For liIndex = 0 To 3
             cboLabTestResult(liIndex).SelectedIndex = 0
             txtObservValue(liIndex).Text = String.Empty
-            txtObservValue(0).ReadOnly = False
+            txtObservValue(liIndex).ReadOnly = False
             cmbLAbnormal(liIndex).SelectedIndex = 0
         Next
         cboLOrderedElsewhere.SelectedIndex = 0
