@@ -470,7 +470,7 @@ ErrHandler:
 			.ColumnCount = cFromColumn.ColumnCount
 			.ColumnDateType = cFromColumn.ColumnDateType
 			.ColumnDescription = cFromColumn.ColumnDescription
-			.ColumnDetailGroupByName = cFromColumn.ColumnGroupByName
+			.ColumnDetailGroupByName = cFromColumn.ColumnDetailGroupByName
 			.ColumnFormat = cFromColumn.ColumnFormat
 			.ColumnGroupBy = cFromColumn.ColumnGroupBy
 			.ColumnGroupByName = cFromColumn.ColumnGroupByName
