@@ -27,7 +27,7 @@ Partial Friend Class frmReportFilter
 		lstReportFields.Items.Clear()
 		
 		If Not gcReport Is Nothing Then
-			For lTemplateID = 1 To gcReport.Templates.Count
+			For lTemplateID = 0 To gcReport.Templates.Count - 1
 				If gcReport.Templates.Item(lTemplateID).Selected Then
 					For lIndex = 0 To lstTemplate.Items.Count - 1
 						If gcReport.Templates.Item(lTemplateID).TemplateName = lstTemplate.Items.Item(lIndex).ToolTipText Then
@@ -38,7 +38,7 @@ Partial Friend Class frmReportFilter
 			Next 
 		End If
 		
-		lFieldIndex = 0
+		lFieldIndex = -1
 		With lstTemplate
 			.Items.Clear()
 			.Columns.Clear()
@@ -47,7 +47,7 @@ Partial Friend Class frmReportFilter
 		End With
 			
 		If Not gcReport Is Nothing Then
-			For lTemplateID = 1 To gcReport.Templates.Count
+			For lTemplateID = 0 To gcReport.Templates.Count - 1
 				If gcReport.Templates.Item(lTemplateID).Selected Then
 					lFieldIndex = lFieldIndex + 1
 					Dim sTip As String
@@ -58,18 +58,18 @@ Partial Friend Class frmReportFilter
 					lstTemplate.Items.Insert(lFieldIndex, "K" & gcReport.Templates.Item(lTemplateID).TemplateID, sTemplateName, "")
 					lstTemplate.Items.Item(lFieldIndex).ToolTipText = sTemplateName
 					lstTemplate.Items.Item(lFieldIndex).Tag = gcReport.Templates.Item(lTemplateID).TemplateType
-                    lstTemplate.Items.Item(lTemplateID).Checked = True
+                    lstTemplate.Items.Item(lFieldIndex).Checked = True
 					
-					For lTableID = 1 To gcReport.Templates.Item(lTemplateID).Tables.Count
-						For lColID = 1 To gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Count
+					For lTableID = 0 To gcReport.Templates.Item(lTemplateID).Tables.Count - 1
+						For lColID = 0 To gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Count - 1
 							sTip = Trim(gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).TableName & "." & gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).ColumnName)
 							
 							If gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).CheckedTemplateColumn Then
 								lReportFieldIndex = lReportFieldIndex + 1
-                                lstReportFields.Items.Insert(lReportFieldIndex, lstTemplate.Items.Item(lFieldIndex).Name & "." & sTip & "." & mobjUtility.ConvertDataType(CShort(gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).DataType)) & "." & lReportFieldIndex, gcReport.Templates.Item(lTemplateID).TemplateName & "." & gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).ColumnName, "")
+                                lstReportFields.Items.Insert(lReportFieldIndex - 1, lstTemplate.Items.Item(lFieldIndex).Name & "." & sTip & "." & mobjUtility.ConvertDataType(CShort(gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).DataType)) & "." & lReportFieldIndex, gcReport.Templates.Item(lTemplateID).TemplateName & "." & gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).ColumnName, "")
 
-                                lstReportFields.Items.Item(lReportFieldIndex).ToolTipText = gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).ColumnName
-                                lstReportFields.Items.Item(lReportFieldIndex).Checked = gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).CheckedTemplateColumn
+                                lstReportFields.Items.Item(lReportFieldIndex - 1).ToolTipText = gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).ColumnName
+                                lstReportFields.Items.Item(lReportFieldIndex - 1).Checked = gcReport.Templates.Item(lTemplateID).Tables.Item(lTableID).Columns.Item(lColID).CheckedTemplateColumn
                             End If
                         Next
                     Next
