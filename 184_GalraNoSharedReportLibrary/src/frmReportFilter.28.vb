@@ -136,6 +136,7 @@ Partial Friend Class frmReportFilter
         msResultWhere = GetWhereSQL()
         fSQLWhere.txtWhere.Text = msResultWhere
 		fSQLWhere.ShowDialog(Me)
+		fSQLWhere.Dispose()
 		fSQLWhere = Nothing
     End Sub
 
