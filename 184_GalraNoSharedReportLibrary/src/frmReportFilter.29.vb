@@ -258,8 +258,8 @@ Err:
                     Case "Not On" : Index = 2
                     Case "After" : Index = 3
                     Case "Before" : Index = 4
-                    Case "OnOrAfter" : Index = 5
-                    Case "OnOrBefore" : Index = 6
+                    Case "OnOrAfter", "On or After" : Index = 5
+                    Case "OnOrBefore", "On or Before" : Index = 6
                     Case "Between" : Index = 7
 
                 End Select
@@ -313,7 +313,7 @@ Err:
                     .ReadOnly = True
                 End With
                 .Columns.Add("ComboBox", "Filter")
-                .Columns.Item(1).Width = Convert.ToInt16(dgrdSPParameters.Width * 0.2)
+                .Columns.Item(1).Width = Convert.ToInt16(objDataGrd.Width * 0.2)
 
                 If eColumnParameter = SPColumnParameter.SPParameter Then
                     Dim ValueColumn As DataGridViewComboBoxColumn
@@ -333,7 +333,7 @@ Err:
                     .Columns.Add("Value", "Value")
                 End If
 
-                .Columns(2).Width = Convert.ToInt16(dgrdSPParameters.Width * 0.4)
+                .Columns(2).Width = Convert.ToInt16(objDataGrd.Width * 0.4)
                 .Columns(2).ReadOnly = False
 
                 ' The CellValidating and CellLeave handlers do nothing until this flag is set, so
@@ -345,8 +345,8 @@ Err:
                     .Columns.Add("Check", "")
                     ' Column 2 drops from 0.4 to 0.3 to make room for the check column: 0.39 + 0.2
                     ' + 0.3 + 0.1 = 0.99 of the width.
-                    .Columns(2).Width = Convert.ToInt16(dgrdSPParameters.Width * 0.3)
-                    .Columns(3).Width = Convert.ToInt16(dgrdSPParameters.Width * 0.1)
+                    .Columns(2).Width = Convert.ToInt16(objDataGrd.Width * 0.3)
+                    .Columns(3).Width = Convert.ToInt16(objDataGrd.Width * 0.1)
                     .Columns(3).SortMode = DataGridViewColumnSortMode.NotSortable
                     .Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
@@ -630,12 +630,12 @@ Err:
 #Region "Manual Filter TextBox KeyPress Event"
 	Private Sub txtCustomChar_KeyPressEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles txtCustomChar.KeyPressEvent
 		Dim Index As Short
-		Dim KeyAscii As Short = Asc(CStr(eventArgs.KeyCode))
+		Dim KeyAscii As Short = CShort(eventArgs.KeyCode)
 		
 		Index = txtCustomChar.GetIndex(eventSender)
 		' When the text is already 500 characters or longer, the key is marked handled unless
-		' KeyAscii computes to 56. And evaluates both conditions.
-		If txtCustomChar(Index).Text.Length >= 500 And KeyAscii <> 56 Then
+		' the key is Backspace. And evaluates both conditions.
+		If txtCustomChar(Index).Text.Length >= 500 And KeyAscii <> CShort(Keys.Back) Then
 			KeyAscii = 0
 		End If
 		
