@@ -81,7 +81,7 @@ Partial Friend Class frmReportFilter
                 End If
                 If cmdAddSqlInItem.Count > iFilterCtr Then cmdAddSqlInItem(iFilterCtr).Enabled = False
                 If cmdAddSqlInItemN.Count > iFilterCtr Then cmdAddSqlInItemN(iFilterCtr).Enabled = False
-                If txtCustomInt(Index) IsNot Nothing Then
+                If txtCustomInt(iFilterCtr) IsNot Nothing Then
                     txtCustomInt(iFilterCtr).Enabled = True
                 End If
                 If cmdAddSqlInItemD.Count > iFilterCtr Then cmdAddSqlInItemD(iFilterCtr).Enabled = False
