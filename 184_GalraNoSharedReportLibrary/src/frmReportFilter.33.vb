@@ -588,6 +588,7 @@ HandleError:
         chkLCanceledOrder.Enabled = True
         chkLShowResult.Enabled = True
         chkLTestNoResult.Enabled = True
+        cboLOrderedElsewhere.Enabled = True
         fraLTestResult.Visible = True
         chkLShowResult.Visible = True
         PopulateLabTestStatus()
