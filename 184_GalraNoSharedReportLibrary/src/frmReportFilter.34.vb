@@ -181,7 +181,7 @@ Partial Friend Class frmReportFilter
     End Sub
 
     Private Sub cmdPPatientContactSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPPatientContactSearch.Click
-        SearchColumnXML(gcReport.Tabs("Patients").Columns("contact_pref_id"), msPersonContactPrefSql, msPersonContactPrefSql, msPersonContactPrefRestoreSQL, ColumnSearch.PatientContactPref)
+        SearchColumnXML(gcReport.Tabs("Patients").Columns("contact_pref_id"), msPersonContactPrefXML, msPersonContactPrefSql, msPersonContactPrefRestoreSQL, ColumnSearch.PatientContactPref)
         LoadSearchCombo(True, cboPPatientContact, msPersonContactPrefSql, DATA, True)
 
     End Sub
