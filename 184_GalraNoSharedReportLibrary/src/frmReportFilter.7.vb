@@ -163,6 +163,7 @@ Partial Class frmReportFilter
                         Call UpdateLogicalGroup(iCol, sData)
                         'UPGRADE_WARNING: Couldn't resolve default property of object macColumns(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                         macColumns(iCol).FilterData = sData
+                        gcReport.Columns(iCol).FilterData = sData
 
                     Case eReportBoolFilterType
                         iNumBoolFields = iNumBoolFields + 1
