@@ -138,7 +138,7 @@ Partial Friend Class frmReportFilter
 			Select Case cboCustomFilterExp(iIndex - 1).Tag
 				Case CStr(modSupport.ValueDataType.DateTime)
 					iTimeIndex = iTimeIndex - 1
-					If iTimeIndex > 0 Then txtCustomDate(iTimeIndex - 1).TabIndex = 1
+					If iTimeIndex > 0 Then txtCustomDate(iTimeIndex).TabIndex = 1
 				Case CStr(modSupport.ValueDataType.MinMaxDate)
 					iTimeIndex = iTimeIndex - 1
 					If iTimeIndex > 0 Then txtCustomDate(iTimeIndex).TabIndex = 1
