@@ -181,28 +181,28 @@ Partial Friend Class frmReportFilter
 			Case 0 'DDescription
 				txtDDescription.Text = vbNullString
 			Case 1 'DDateOnset
-				lblDDateOnsetFrom.Text = msDDateOnsetFrom
-				lblDDateOnsetTo.Text = msDDateOnsetTo
 				msDDateOnsetFrom = String.Empty
 				msDDateOnsetTo = String.Empty
+				lblDDateOnsetFrom.Text = msDDateOnsetFrom
+				lblDDateOnsetTo.Text = msDDateOnsetTo
 				txtDDateOnset.Visible = Not (cboDFilter(1).SelectedIndex = 7)
 				lblDDateOnsetFrom.Visible = (cboDFilter(1).SelectedIndex = 7)
 				lblDDateOnsetTo.Visible = (cboDFilter(1).SelectedIndex = 7)
 				txtDDateOnset.CtlText = vbNullString
 			Case 2 'DDateDiagnosed
-				lblDDateDiagnosedFrom.Text = msDDateDiagnosedFrom
-				lblDDateDiagnosedTo.Text = msDDateDiagnosedTo
 				msDDateDiagnosedFrom = String.Empty
 				msDDateDiagnosedTo = String.Empty
+				lblDDateDiagnosedFrom.Text = msDDateDiagnosedFrom
+				lblDDateDiagnosedTo.Text = msDDateDiagnosedTo
 				txtDDateDiagnosed.Visible = Not (cboDFilter(2).SelectedIndex = 7)
 				lblDDateDiagnosedFrom.Visible = (cboDFilter(2).SelectedIndex = 7)
 				lblDDateDiagnosedTo.Visible = (cboDFilter(2).SelectedIndex = 7)
 				txtDDateDiagnosed.CtlText = vbNullString
 			Case 3 'DDateResolved
-				lblDDateResolvedFrom.Text = msDDateResolvedFrom
-				lblDDateResolvedTo.Text = msDDateResolvedTo
 				msDDateResolvedFrom = String.Empty
 				msDDateResolvedTo = String.Empty
+				lblDDateResolvedFrom.Text = msDDateResolvedFrom
+				lblDDateResolvedTo.Text = msDDateResolvedTo
 				txtDDateResolved.Visible = Not (cboDFilter(3).SelectedIndex = 7)
 				lblDDateResolvedFrom.Visible = (cboDFilter(3).SelectedIndex = 7)
 				lblDDateResolvedTo.Visible = (cboDFilter(3).SelectedIndex = 7)
@@ -463,10 +463,10 @@ Partial Friend Class frmReportFilter
 	Private Sub ClearLabFilter(ByVal ControlIndex As Short)
 		Select Case ControlIndex
 			Case 0 ' collection date
-				lblLCollectDateFrom.Text = msLCollectDateFrom
-				lblLCollectDateTo.Text = msLCollectDateTo
 				msLCollectDateFrom = String.Empty
 				msLCollectDateTo = String.Empty
+				lblLCollectDateFrom.Text = msLCollectDateFrom
+				lblLCollectDateTo.Text = msLCollectDateTo
 				miLCollectDateDayAgo = 0
 				miLCollectDateMonthAgo = 0
 				miLCollectDateYearAgo = 0
@@ -476,10 +476,10 @@ Partial Friend Class frmReportFilter
 				txtLCollDate.CtlText = vbNullString
 			Case 1 'LTestResultDate
 				' Unlike the collection date, the day, month and year counts are kept here.
-				lblLResultDateFrom.Text = msLTestResultDateFrom
-				lblLResultDateTo.Text = msLTestResultDateTo
 				msLTestResultDateFrom = String.Empty
 				msLTestResultDateTo = String.Empty
+				lblLResultDateFrom.Text = msLTestResultDateFrom
+				lblLResultDateTo.Text = msLTestResultDateTo
 				txtLResultDate.Visible = Not (cboLFilter(1).SelectedIndex = 7)
 				lblLResultDateFrom.Visible = (cboLFilter(1).SelectedIndex = 7)
 				lblLResultDateTo.Visible = (cboLFilter(1).SelectedIndex = 7)
