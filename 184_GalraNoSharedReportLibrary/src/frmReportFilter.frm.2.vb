@@ -72,11 +72,11 @@ Partial Friend Class frmReportFilter
         txtProbResolvedDate.Text = ""
         lblProbResolvedDateFrom.Text = ""
         lblProbResolvedDateTo.Text = ""
-        msPDateResolvedFrom = ""
-        msPDateResolvedTo = ""
-        miPDateResolvedDay = 0
-        miPDateResolvedMonth = 0
-        miPDateResolvedYear = 0
+        msProbDateResolvedFrom = ""
+        msProbDateResolvedTo = ""
+        miProbDateResolvedDay = 0
+        miProbDateResolvedMonth = 0
+        miProbDateResolvedYear = 0
 
         cboProbCreateTimestamp.SelectedIndex = 0
         txtProbCreateTimestamp.Text = ""
