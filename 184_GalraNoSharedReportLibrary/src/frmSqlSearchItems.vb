@@ -45,7 +45,7 @@ Friend Class frmSqlSearchItems
         Next
 
         If strResult.Length > 0 Then
-            If strResult.Substring(strResult.Length - 1, 1) = "," Then
+            If strResult.Substring(strResult.Length - 1, 1) = "," OrElse strResult.Substring(strResult.Length - 1, 1) = "|" Then
                 strResult = strResult.Remove(strResult.Length - 1, 1)
             End If
         End If
