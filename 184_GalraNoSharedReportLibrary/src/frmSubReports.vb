@@ -72,6 +72,7 @@ SearchError:
         Else
             Me.Text = "Edit Report"
         End If
+        mbFilter = False
 
         cmdDelete.Enabled = gcTopReport.Reports.Count > 1
 
@@ -142,7 +143,7 @@ SearchError:
     Private Sub TreeViewSubReports_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeViewSubReports.NodeMouseClick
         Dim Node As System.Windows.Forms.TreeNode = eventArgs.Node
 
-        TreeViewSubReports.SelectedNode.BeginEdit()
+        Node.BeginEdit()
 
     End Sub
     ''' <summary>
