@@ -122,12 +122,12 @@ Module modMainSupport
                                  ByRef sUserName As String, _
                                  ByRef sPassword As String)
 
-        ' Errors are swallowed, so any ByRef output not yet assigned keeps the value the caller
-        ' passed in.
+        ' Errors are logged and not rethrown, so any ByRef output not yet assigned keeps the value
+        ' the caller passed in.
         Try
 
             ' sIniFileName is ByRef, so the default name is written back to the caller's variable.
-            If sIniFileName.Length = 0 Then
+            If Len(sIniFileName) = 0 Then
                 sIniFileName = "NGConfig.INI"
             End If
 
@@ -138,6 +138,8 @@ Module modMainSupport
             sPassword = GalraNo.Core.Configuration.AppConfig.Instance.GetPWD
 
         Catch ex As Exception
+            Err.Source = "modMainSupport.GetDataSourceInfo"
+            WriteErrorLog(Err, "")
         End Try
     End Sub
 
