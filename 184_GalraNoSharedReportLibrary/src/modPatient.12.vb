@@ -149,7 +149,7 @@ Partial Module modPatient
 
             If .NumberOfTimesFilterIndex > 0 AndAlso String.IsNullOrEmpty(.SelectedSQLs(0).SQL) Then
                 Str = Str & " INNER JOIN (select person_id ,count(*) pn From patient_procedure"
-                Str = Str & " WHERE patient_procedure.practice_id in (" & PracticesList() & ")"
+                Str = Str & " WHERE patient_procedure.delete_ind = 'N' AND patient_procedure.practice_id in (" & PracticesList() & ")"
                 Str = Str & " AND patient_procedure.enterprise_id = '" & gcReport.EnterpriceID & "'"
                 Str = Str & " Group by person_id Having count(*) " & .NumberOfTimesFilter() _
                     & " " & CLng(Val(.NumberOfTimes)) & " ) procedure_number "
@@ -174,6 +174,7 @@ ExitHere:
 ErrorHandler:
         Err.Source = "modPatient.ProcedureSQL"
         Call WriteErrorLog(Err, "")
+        Str = String.Empty
         Resume ExitHere
     End Function
 
@@ -277,6 +278,7 @@ ErrorHandler:
                 If .Columns("create_timestamp").SelectedReportColumn Then Str = Str & ",create_timestamp "
             End If
         End With
+        If Str.StartsWith(",") Then Str = Str.Substring(1)
         Return Str
     End Function
 
@@ -299,19 +301,19 @@ ErrorHandler:
                 Str = Str & " and pa.allergy_id in (Select allergy_id from " & AllergyIDTmpTbl & ") "
             End If
             If .PatientHaveHad And .BeforeAfterIndex > 0 And Val(.BeforeAfterDate) > 0 Then
-                Str = Str & " And pa.date_onset " & .BeforeAfter & " " & .BeforeAfterDate
+                Str = Str & " And pa.date_onset " & .BeforeAfter & " '" & Replace(CStr(.BeforeAfterDate), "'", "''") & "'"
             ElseIf .PatientHaveHad And .BeforeAfterIndex > 0 And (.YearAgo > 0 Or .MonthAgo > 0 Or .DayAgo > 0) Then
-                Str = Str & " And pa.date_onset " & .BeforeAfter & " " & .DateVariable(True)
+                Str = Str & " And pa.date_onset " & .BeforeAfter & " '" & .DateVariable(True) & "'"
             ElseIf .PatientHaveHad Then
                 Str = Str & " And pa.date_onset <= '" & mobjUtility.ConvertDateToString(Today) & "'"
             End If
             If .PatientHaveNotHad Then
                 If Len(.TabSQL) > 0 Then
                     Str = Str & " And pa.person_id not in(Select person_id from patient_allergy " _
-                        & " where date_onset > " & .DateVariable(True)
+                        & " where date_onset > '" & .DateVariable(True) & "'"
                     Str = Str & " and patient_allergy.allergy_id in (Select allergy_id from " & AllergyIDTmpTbl & ") "
                 Else
-                    Str = Str & " And pa.person_id not in(Select person_id from patient_allergy where date_onset > " & .DateVariable(True)
+                    Str = Str & " And pa.person_id not in(Select person_id from patient_allergy where date_onset > '" & .DateVariable(True) & "'"
                 End If
                 Str = Str & ")"
             End If
