@@ -58,28 +58,28 @@ Partial Module modPatient
 
         If AllergyTab.Columns("date_onset").FieldFilterDate_Renamed > 0 Then
             SQLResults = SQLResults & " AND " & AllergyTab.Columns("date_onset").SQLWhere
-            SQLResults = SQLResults & " AND (pa.date_onset is not null or pa.date_onset <> '')"
+            SQLResults = SQLResults & " AND (pa.date_onset is not null and pa.date_onset <> '')"
         End If
 
         If AllergyTab.Columns("date_resolved").FieldFilterDate_Renamed > 0 Then
             SQLResults = SQLResults & " AND " & AllergyTab.Columns("date_resolved").SQLWhere
-            SQLResults = SQLResults & " AND (pa.date_resolved is not null or pa.date_resolved <> '')"
+            SQLResults = SQLResults & " AND (pa.date_resolved is not null and pa.date_resolved <> '')"
 
         End If
 
         If AllergyTab.Columns("allergy_comment").FieldFilter_Renamed > 0 Then
             SQLResults = SQLResults & " AND " & AllergyTab.Columns("allergy_comment").SQLWhere
-            SQLResults = SQLResults & " AND (pa.allergy_comment is not null or pa.allergy_comment <> '')"
+            SQLResults = SQLResults & " AND (pa.allergy_comment is not null and pa.allergy_comment <> '')"
 
         End If
         If AllergyTab.Columns("create_timestamp").FieldFilterDate_Renamed > 0 Then
             SQLResults = SQLResults & " AND " & AllergyTab.Columns("create_timestamp").SQLWhere
-            SQLResults = SQLResults & " AND (pa.create_timestamp is not null or pa.create_timestamp <> '')"
+            SQLResults = SQLResults & " AND (pa.create_timestamp is not null and pa.create_timestamp <> '')"
         End If
 
         If AllergyTab.Columns("rxn_desc").FieldFilter_Renamed > 0 Then
             SQLResults = SQLResults & " AND " & AllergyTab.Columns("rxn_desc").SQLWhere
-            SQLResults = SQLResults & " AND (pa.rxn_desc is not null or pa.rxn_desc <> '')"
+            SQLResults = SQLResults & " AND (pa.rxn_desc is not null and pa.rxn_desc <> '')"
 
         End If
         AllergyTab = Nothing
