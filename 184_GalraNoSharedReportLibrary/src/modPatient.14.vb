@@ -86,7 +86,7 @@ Partial Module modPatient
         'modified for task #:437456
         If cTab.Columns("create_timestamp").FieldFilterDate_Renamed > 0 Then
             MedicationSQL = MedicationSQL & " AND " & cTab.Columns("create_timestamp").SQLWhere
-            MedicationSQL = MedicationSQL & " AND (" & "pm.create_timestamp is not null or pm.create_timestamp <> ''" & ")"
+            MedicationSQL = MedicationSQL & " AND (" & "pm.create_timestamp is not null and pm.create_timestamp <> ''" & ")"
         End If
         If cTab.Columns("rx_refills").FieldFilter_Renamed > 0 Then
             MedicationSQL = MedicationSQL & " AND " & TableName & "." & cTab.Columns("rx_refills").SQLWhere
