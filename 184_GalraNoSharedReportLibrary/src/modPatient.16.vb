@@ -19,6 +19,7 @@ Partial Module modPatient
 		Dim NonMatchSQL As String
 		Dim Desc_SQL As String
 		Dim SelectCalled As Boolean
+		Dim OuterOpened As Boolean
 		Dim x As ZALRONIXColumn
 		On Error GoTo PROC_ERR
 
@@ -108,7 +109,7 @@ Partial Module modPatient
 				CrtSQL = CrtSQL & " Left Join provider_mstr ON (ln.ordering_provider = provider_mstr.provider_id) "
 				CrtSQL = CrtSQL & " WHERE ln.person_id is not null "
 				If gbUserIsProvider = False Then
-					CrtSQL = CrtSQL & " AND lrop.confidential_ind <> 'Y' "
+					CrtSQL = CrtSQL & " AND (lrop.ngn_order_num is null OR lrop.confidential_ind <> 'Y') "
 				End If
 			ElseIf .TabReportID = 2 Then
 				CrtSQL = CrtSQL & " FROM lab_nor ln "
@@ -139,7 +140,7 @@ Partial Module modPatient
 						CrtSQL = CrtSQL & " FROM lab_results_obr_p Left Join lab_results_obx ON (lab_results_obr_p.unique_obr_num = lab_results_obx.unique_obr_num )"
 						CrtSQL = CrtSQL & " WHERE 1 = 1 "
 						If gbUserIsProvider = False Then
-							CrtSQL = CrtSQL & " AND lrop.confidential_ind <> 'Y' "
+							CrtSQL = CrtSQL & " AND lab_results_obr_p.confidential_ind <> 'Y' "
 						End If
 						If Len(.TabSQL) > 0 Or Len(.TabSQL_XREF) > 0 Then
 							CrtSQL = CrtSQL & " AND ngn_order_num IN"
@@ -152,16 +153,19 @@ Partial Module modPatient
 						If .Columns("result_desc").FieldFilter_Renamed > 0 Then
 							' Single quotes are doubled for the literal, e.g. O'Neil becomes
 							' O''Neil.
-							CrtSQL = CrtSQL & " AND lab_results_obx.result_desc = '" & Replace(.Columns("result_desc").FieldValue, "'", "''") & "'"
+							Desc_SQL = Desc_SQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc").FieldValue, "'", "''") & "'"
 						End If
 						If .Columns("result_desc1").FieldFilter_Renamed > 0 Then
-							CrtSQL = CrtSQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc1").FieldValue, "'", "''") & "'"
+							Desc_SQL = Desc_SQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc1").FieldValue, "'", "''") & "'"
 						End If
 						If .Columns("result_desc2").FieldFilter_Renamed > 0 Then
-							CrtSQL = CrtSQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc2").FieldValue, "'", "''") & "'"
+							Desc_SQL = Desc_SQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc2").FieldValue, "'", "''") & "'"
 						End If
 						If .Columns("result_desc3").FieldFilter_Renamed > 0 Then
-							CrtSQL = CrtSQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc3").FieldValue, "'", "''") & "'"
+							Desc_SQL = Desc_SQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc3").FieldValue, "'", "''") & "'"
+						End If
+						If Len(Desc_SQL) > 0 Then
+							CrtSQL = CrtSQL & " AND (" & Mid(Desc_SQL, 5) & ")"
 						End If
 
 						CrtSQL = CrtSQL & " GROUP BY lab_results_obr_p.person_id) as my_table"
@@ -179,7 +183,7 @@ Partial Module modPatient
 						CrtSQL = CrtSQL & " FROM lab_results_obr_p Left Join lab_results_obx ON (lab_results_obr_p.unique_obr_num = lab_results_obx.unique_obr_num )"
 						CrtSQL = CrtSQL & " WHERE 1 = 1 "
 						If gbUserIsProvider = False Then
-							CrtSQL = CrtSQL & " AND lrop.confidential_ind <> 'Y' "
+							CrtSQL = CrtSQL & " AND lab_results_obr_p.confidential_ind <> 'Y' "
 						End If
 						If Len(.TabSQL) > 0 Or Len(.TabSQL_XREF) > 0 Then
 							CrtSQL = CrtSQL & " AND ngn_order_num IN"
@@ -188,16 +192,19 @@ Partial Module modPatient
 							CrtSQL = CrtSQL & ")"
 						End If
 						If .Columns("result_desc").FieldFilter_Renamed > 0 Then
-							CrtSQL = CrtSQL & " AND lab_results_obx.result_desc = '" & Replace(.Columns("result_desc").FieldValue, "'", "''") & "'"
+							Desc_SQL = Desc_SQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc").FieldValue, "'", "''") & "'"
 						End If
 						If .Columns("result_desc1").FieldFilter_Renamed > 0 Then
-							CrtSQL = CrtSQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc1").FieldValue, "'", "''") & "'"
+							Desc_SQL = Desc_SQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc1").FieldValue, "'", "''") & "'"
 						End If
 						If .Columns("result_desc2").FieldFilter_Renamed > 0 Then
-							CrtSQL = CrtSQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc2").FieldValue, "'", "''") & "'"
+							Desc_SQL = Desc_SQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc2").FieldValue, "'", "''") & "'"
 						End If
 						If .Columns("result_desc3").FieldFilter_Renamed > 0 Then
-							CrtSQL = CrtSQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc3").FieldValue, "'", "''") & "'"
+							Desc_SQL = Desc_SQL & " OR lab_results_obx.result_desc = '" & Replace(.Columns("result_desc3").FieldValue, "'", "''") & "'"
+						End If
+						If Len(Desc_SQL) > 0 Then
+							CrtSQL = CrtSQL & " AND (" & Mid(Desc_SQL, 5) & ")"
 						End If
 						CrtSQL = CrtSQL & " GROUP BY lab_results_obr_p.person_id) as my_table"
 						CrtSQL = CrtSQL & " ON (lrop.person_id = my_table.person_id and lrop.coll_date_time = my_table.coll_date_time)"
@@ -219,6 +226,7 @@ Partial Module modPatient
 					.Columns("observ_value").SQLWhere().Length > 0) Or _
 					.Columns("abnorm_flags").FieldFilter_Renamed > 0 Then
 					CrtSQL = CrtSQL & " AND (("
+					OuterOpened = True
 					If .Columns("result_desc").FieldFilter_Renamed > 0 Then
 						CrtSQL = CrtSQL & " lrox." & .Columns("result_desc").ColumnName & " = '" & Replace(.Columns("result_desc").FieldValue, "'", "''") & "'"
 						' " AND " is added only when another condition of the same group follows,
@@ -249,13 +257,14 @@ Partial Module modPatient
 					.Columns("observ_value1").SQLWhere().Length > 0) Or _
 					.Columns("abnorm_flags1").FieldFilter_Renamed > 0 Then
 					' A later group starts with OR when any earlier group has a filter. Otherwise
-					' it begins the clause with AND, so the clause still attaches to the WHERE.
+					' it begins the clause with AND and opens the outer parenthesis.
 					If .Columns("result_desc").FieldFilter_Renamed > 0 Or _
 						.Columns("observ_value").FieldFilter_Renamed > 0 Or _
 						.Columns("abnorm_flags").FieldFilter_Renamed > 0 Then
 						CrtSQL = CrtSQL & " OR ("
 					Else
-						CrtSQL = CrtSQL & " AND ("
+						CrtSQL = CrtSQL & " AND (("
+						OuterOpened = True
 					End If
 					If .Columns("result_desc1").FieldFilter_Renamed > 0 Then
 						CrtSQL = CrtSQL & " lrox.result_desc = '" & Replace(.Columns("result_desc1").FieldValue, "'", "''") & "'"
@@ -290,7 +299,8 @@ Partial Module modPatient
 						.Columns("abnorm_flags1").FieldFilter_Renamed > 0 Then
 						CrtSQL = CrtSQL & " OR ("
 					Else
-						CrtSQL = CrtSQL & " AND ("
+						CrtSQL = CrtSQL & " AND (("
+						OuterOpened = True
 					End If
 					If .Columns("result_desc2").FieldFilter_Renamed > 0 Then
 						CrtSQL = CrtSQL & " lrox.result_desc = '" & Replace(.Columns("result_desc2").FieldValue, "'", "''") & "'"
@@ -328,7 +338,8 @@ Partial Module modPatient
 						.Columns("abnorm_flags2").FieldFilter_Renamed > 0 Then
 						CrtSQL = CrtSQL & " OR ("
 					Else
-						CrtSQL = CrtSQL & " AND ("
+						CrtSQL = CrtSQL & " AND (("
+						OuterOpened = True
 					End If
 					If .Columns("result_desc3").FieldFilter_Renamed > 0 Then
 						CrtSQL = CrtSQL & " lrox.result_desc = '" & Replace(.Columns("result_desc3").FieldValue, "'", "''") & "'"
@@ -351,12 +362,12 @@ Partial Module modPatient
 						CrtSQL = CrtSQL & LabSQLEntry("")
 					End If
 				End If
-				' This test must stay identical to the one that opened the first group. Otherwise
+				' This test must cover every group that can open the outer parenthesis. Otherwise
 				' the outer parenthesis opened by " AND ((" is left unclosed or closed twice.
 				If .Columns("result_desc").FieldFilter_Renamed > 0 Or _
 					(.Columns("observ_value").FieldFilter_Renamed > 0 And _
 					.Columns("observ_value").SQLWhere().Length > 0) Or _
-					.Columns("abnorm_flags").FieldFilter_Renamed > 0 Then
+					.Columns("abnorm_flags").FieldFilter_Renamed > 0 Or OuterOpened Then
 					CrtSQL = CrtSQL & ")"
 				End If
 			End If
