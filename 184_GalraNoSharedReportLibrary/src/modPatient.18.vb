@@ -195,7 +195,7 @@ ERROR_Renamed:
                     sSql = TableName
                 End If
             Next iLBound
-            sSql += ")"
+            If geDBType <> 4 Then sSql += ")"
         End If
         ConvertTextFieldToNumeric = sSql
 EXIT_Renamed:
@@ -203,6 +203,7 @@ EXIT_Renamed:
         '
 ERROR_Renamed:
         sSql = TableName
+        ConvertTextFieldToNumeric = TableName
         Err.Source = "modPatient.ConvertTextFieldToNumeric"
         WriteErrorLog(Err, String.Empty)
         Resume EXIT_Renamed
@@ -242,6 +243,7 @@ ERROR_Renamed:
                     ' that keeps only rows whose checked columns hold numeric text. The subquery
                     ' is still given the table's alias.
                     If gcReport.ConvertToNumeric = 1 Then
+                        ReDim sFieldsName(-1)
                         'Loops Through Columns Collection
                         For Each oCol In ocTable.Columns
                             'If Column Was Selected Then Append To Query
@@ -256,9 +258,9 @@ ERROR_Renamed:
                                 End If
 
                                 ' iColumnNum keeps counting across all tables and starts from the
-                                ' caller's value, so it is used directly as the array index.
-                                ReDim Preserve sFieldsName(iColumnNum)
-                                sFieldsName(iColumnNum) = oCol.ColumnName 'add strings to array for column name
+                                ' caller's value, while sFieldsName holds only this table's columns.
+                                ReDim Preserve sFieldsName(UBound(sFieldsName) + 1)
+                                sFieldsName(UBound(sFieldsName)) = oCol.ColumnName 'add strings to array for column name
 
                                 iColumnNum = iColumnNum + 1
 
@@ -320,11 +322,11 @@ ERROR_Renamed:
 
 
         If Not gcReport.DbObjects Is Nothing Then
-            ' The array is sized from the first object's column count. Slot 0 is left unused and
-            ' columns are written from slot 1.
+            ' The array is first sized from the first object's column count and grows as needed.
+            ' Slot 0 is left unused and columns are written from slot 1.
             ReDim gacColumns(gcReport.DbObjects.Item(0).Columns.count)
+            iColNum = 1
             For Each ocDbObj In gcReport.DbObjects
-                iColNum = 1
                 ' Every object gets the temp table name of the "StorProc" tab, including objects
                 ' that are not selected.
                 ocDbObj.TempTableName = gcReport.Tabs("StorProc").TempTableName
@@ -352,6 +354,9 @@ ERROR_Renamed:
                         End If
                         iColumnNum = iColumnNum + 1
 
+                        If iColNum > UBound(gacColumns) Then
+                            ReDim Preserve gacColumns(iColNum)
+                        End If
                         If gacColumns(iColNum) Is Nothing Then
                             gacColumns(iColNum) = New MITAREXReportColumns
                         End If
