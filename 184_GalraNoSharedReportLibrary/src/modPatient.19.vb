@@ -170,7 +170,8 @@ Partial Module modPatient
             With gacColumns(iColumnCounter)
                 .ColumnName = " Location"
                 .OrigColumnName = .ColumnName
-                If .ColumnWidth < 0 Then
+                If .ColumnWidth <= 0 Then
+                    .ColumnWidth = 0
                 Else
                     .ColumnWidth = 1100
                 End If
