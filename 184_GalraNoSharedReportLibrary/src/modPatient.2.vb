@@ -236,7 +236,7 @@ Partial Module modPatient
                     .Columns = .Columns & sDiagnosisTmpTbl & ".date_diagnosed, " & sDiagnosisTmpTbl & ".date_resolved, "
                     .Columns = .Columns & sDiagnosisTmpTbl & ".date_onset_sympt," & sDiagnosisTmpTbl & ".note, " & sDiagnosisTmpTbl & ".chronic_ind, "
                     .Columns = .Columns & sDiagnosisTmpTbl & ".severity_description," & sDiagnosisTmpTbl & ".status_description, "
-                    .Columns = .Columns & sProblemsTmpTbl & ".create_timestamp"
+                    .Columns = .Columns & sDiagnosisTmpTbl & ".create_timestamp"
                     ' Never-had joins keep every demographic row and match on person_id only, so
                     ' rows from any practice count. Otherwise the join also matches practice_id.
                     ' An inner join drops patients with no diagnosis row. The left join used for a
@@ -302,7 +302,7 @@ Partial Module modPatient
                     .Columns = .Columns & "," & sProcedureTmpTbl & ".referring_provider_name," & sProcedureTmpTbl & ".accept_assign_ind"
                     .Columns = .Columns & "," & sProcedureTmpTbl & ".suppress_billing_ind"
                     .Columns = .Columns & "," & sProcedureTmpTbl & ".provider_description"
-                    .Columns = .Columns & "," & sProcedureTmpTbl & ".payer_name, " & sProblemsTmpTbl & ".create_timestamp"
+                    .Columns = .Columns & "," & sProcedureTmpTbl & ".payer_name, " & sProcedureTmpTbl & ".create_timestamp"
                     If gcReport.Tabs("Procedure").PatientHaveNeverHad Then
                         .Table = .Table & " Left Join " & sProcedureTmpTbl & " ON (" & sDemographicTmpTbl & ".person_id = " & sProcedureTmpTbl & ".person_id )"
                     Else
