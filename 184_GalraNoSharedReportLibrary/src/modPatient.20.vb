@@ -20,6 +20,7 @@ Imports GalraNo.Epm.Components.AppHelper
 Imports GalraNo.Epm.Components.Misc
 
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports System.Xml
 Imports System.IO
 Imports GalraNo.Core
@@ -119,7 +120,7 @@ Err_Renamed:
                 With gacColumns(PayerStaticColumns)
                     .ColumnName = " Payer Name"
                     .OrigColumnName = .ColumnName
-                    If .ColumnWidth < 0 Then
+                    If .ColumnWidth <= 0 Then
                         .ColumnWidth = CShort(0)
                     Else
                         .ColumnWidth = CShort(3600)
@@ -136,7 +137,7 @@ Err_Renamed:
                     With gacColumns(PayerStaticColumns)
                         .ColumnName = " Payer City"
                         .OrigColumnName = .ColumnName
-                        If .ColumnWidth < 0 Then
+                        If .ColumnWidth <= 0 Then
                             .ColumnWidth = CShort(0)
                         Else
                             .ColumnWidth = CShort(3600)
@@ -153,7 +154,7 @@ Err_Renamed:
                         With gacColumns(PayerStaticColumns)
                             .ColumnName = " Payer State"
                             .OrigColumnName = .ColumnName
-                            If .ColumnWidth < 0 Then
+                            If .ColumnWidth <= 0 Then
                                 .ColumnWidth = CShort(0)
                             Else
                                 .ColumnWidth = CShort(405)
@@ -170,7 +171,7 @@ Err_Renamed:
                             With gacColumns(PayerStaticColumns)
                                 .ColumnName = " Payer Zip"
                                 .OrigColumnName = .ColumnName
-                                If .ColumnWidth < 0 Then
+                                If .ColumnWidth <= 0 Then
                                     .ColumnWidth = CShort(0)
                                 Else
                                     .ColumnWidth = CShort(550)
@@ -715,7 +716,7 @@ Err_Renamed:
         If sSearchString.Length > 0 Then
             sTempLogicalSQL = String.Empty
             For Each objSelectedSQL In gcReport.Tabs(TabName).SelectedSQLs
-                While sSearchString.Contains(TabName & " Search " & iIndex + 1)
+                While Regex.IsMatch(sSearchString, Regex.Escape(TabName & " Search " & iIndex + 1) & "(?!\d)")
                     iSequence = 0
                     sTempLogicalSQL = String.Empty
                     '8/28/2015 - Because ther is more than one kind of object with the same WhereSelectedSQLObject name, you cannot put this loop into a function,
@@ -737,7 +738,7 @@ Err_Renamed:
                             End If
                             sTempLogicalSQL = sTempLogicalSQL & MedicationWhereSelectedSQLObject(objSelectedSQL, gcReport.Tabs(TabName).TempTableName, iSequence)
                     End Select
-                    sSearchString = sSearchString.Replace(TabName & " Search " & iIndex + 1, " ( 1 = 1 " & sTempLogicalSQL & ")")
+                    sSearchString = Regex.Replace(sSearchString, Regex.Escape(TabName & " Search " & iIndex + 1) & "(?!\d)", Function(m As Match) " ( 1 = 1 " & sTempLogicalSQL & ")")
 
                 End While
                 iIndex = iIndex + 1
