@@ -137,9 +137,9 @@ L1:
             .Init()
             .Trans = "select "
             .Table = sSPTmpTbl
-            .Columns = sColumns
+            .Columns = String.Empty
             If Len(sColumns) > 0 Then
-                .Columns &= ", " & sColumns
+                .Columns &= sColumns
             End If
             .OrderBy = "order by " & gacColumns(1).FilterColumn
             ' "1 = 1" lets every filter clause begin with its own AND or OR.
@@ -622,7 +622,7 @@ L1:
             If .Columns("create_timestamp").FieldFilterDate_Renamed > 0 Then
                 ' Unlike the other columns, this SQLWhere gets no table prefix.
                 sFilterSQL = sFilterSQL & " AND " & .Columns("create_timestamp").SQLWhere
-                sFilterSQL &= " AND (pp.create_timestamp is not null or pp.create_timestamp <> '')"
+                sFilterSQL &= " AND (pp.create_timestamp is not null and pp.create_timestamp <> '')"
             End If
 
             'description
