@@ -394,7 +394,7 @@ FunctionError:
         With gcReport.Tabs("Problems")
 
             If ColumnExists("chronic_ind", .Columns) Then
-                If .Columns("chronic_ind ").SelectedReportColumn Then
+                If .Columns("chronic_ind").SelectedReportColumn Then
                     SQLString = SQLString & ",pp.chronic_ind  "
                 End If
             End If
