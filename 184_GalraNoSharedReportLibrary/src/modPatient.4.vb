@@ -195,7 +195,7 @@ l1:
             If (Len(.TabSQL) > 0 Or Len(.TabSQL_XREF) > 0) Then
                 SQL = SQL & " AND imm_nor.order_num IN"
                 SQL = SQL & " (SELECT order_num from imm_order_vaccines "
-                SQL = SQL & " WHERE cvx_code  IN ( SELECT cvx_code from " & ImmIDTmpTbl & " )"
+                SQL = SQL & " WHERE cvx_code  IN ( SELECT cvx from " & ImmIDTmpTbl & " )"
                 SQL = SQL & ")"
             End If
             If geDBType = DatabaseType.SQLServer Then
@@ -221,7 +221,7 @@ l1:
             If .PatientHaveNotHad Then
                 If Len(.TabSQL) > 0 Then
                     SQL = SQL & " AND imm_nor.order_num not in(Select order_num from imm_order_vaccines Inner Join " & ImmIDTmpTbl
-                    SQL = SQL & " ON (imm_order_vaccines.cvx_code = " & ImmIDTmpTbl & ".cvx_code) "
+                    SQL = SQL & " ON (imm_order_vaccines.cvx_code = " & ImmIDTmpTbl & ".cvx) "
                     SQL = SQL & ")"
                 ElseIf geDBType = DatabaseType.SQLServer Then
                     If .PatientHaveHad And .BeforeAfterIndex > 0 And Val(.BeforeAfterDate) > 0 Then
@@ -275,7 +275,7 @@ l1:
                     If Len(.TabSQL) > 0 Or Len(.TabSQL_XREF) > 0 Then
                         SQL = SQL & " AND imm_nor.order_num NOT IN"
                         SQL = SQL & " (SELECT order_num from imm_order_vaccines "
-                        SQL = SQL & " WHERE cvx_code  IN ( SELECT cvx_code from " & ImmIDTmpTbl & " )"
+                        SQL = SQL & " WHERE cvx_code  IN ( SELECT cvx from " & ImmIDTmpTbl & " )"
                         SQL = SQL & ")"
                     End If
                 End If
