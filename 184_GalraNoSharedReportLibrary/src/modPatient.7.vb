@@ -381,6 +381,7 @@ Err_:
                 sNegativeWhereExp = sNegativeWhereExp & " NOT " & sWhere
             End If
             If Not String.IsNullOrEmpty(sFirstDate) And Not String.IsNullOrEmpty(sSecondDate) Then
+                If sNegativeWhereExp.Length > 0 Then sNegativeWhereExp = sNegativeWhereExp & " AND "
                 sNegativeWhereExp = sNegativeWhereExp & " NOT (isnull(" & sTableName & ".create_timestamp,'') >= '" & sFirstDate & "' "
                 sNegativeWhereExp = sNegativeWhereExp & " AND isnull(" & sTableName & ".create_timestamp,'') <= '" & sSecondDate & " 23:59:59.999')"
             End If
