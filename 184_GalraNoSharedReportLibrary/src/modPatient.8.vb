@@ -51,7 +51,8 @@ Partial Module modPatient
         ElseIf objDiagnosis.Active = ZALRONIXTab.ActiveStates.Inactive Then
             strSQL = strSQL & " AND " & TableName & ".date_resolved <= " & ss & _
                     " AND " & TableName & ".date_resolved is not NULL" & _
-                    " AND " & TableName & ".date_resolved <> '' "
+                    " AND " & TableName & ".date_resolved <> ''" & _
+                    " AND " & TableName & ".date_resolved <> '00000000' "
         End If
 
         filterForDateTime = ZALRONIXColumn.FieldFilter.None_Filter
