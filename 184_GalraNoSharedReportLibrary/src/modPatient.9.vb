@@ -86,13 +86,13 @@ Partial Module modPatient
                 patientPovCat = patientPovCat & PracticesList() & ")"
                 ' Column 1 is chosen when income is at or below its figure. Otherwise the smallest
                 ' column whose figure is at or above the income is taken, and failing that the
-                ' largest column whose figure is above it. A patient matching none of these gets a
+                ' largest column when its figure is below the income. A patient matching none of these gets a
                 ' null category through the LEFT JOIN.
                 patientPovCat = patientPovCat & " AND ((afi1.family_annual_income <= ppd1.patient_pov_data AND ppd1.patient_pov_col = 1) OR "
                 patientPovCat = patientPovCat & " ((afi1.family_annual_income <= ppd1.patient_pov_data ) AND ppd1.patient_pov_col != 1"
                 patientPovCat = patientPovCat & " AND ppd1.patient_pov_col = (SELECT MIN(patient_pov_col) FROM patient_poverty_detail WHERE patient_poverty_detail.patient_pov_row = ppd1.patient_pov_row and patient_poverty_detail.patient_pov_data >= afi1.family_annual_income)) OR "
                 patientPovCat = patientPovCat & " ((afi1.family_annual_income > ppd1.patient_pov_data ) AND ppd1.patient_pov_col != 1 "
-                patientPovCat = patientPovCat & " AND ppd1.patient_pov_col = (SELECT MAX(patient_pov_col) FROM patient_poverty_detail WHERE patient_poverty_detail.patient_pov_row = ppd1.patient_pov_row and patient_poverty_detail.patient_pov_data > afi1.family_annual_income  ))))"
+                patientPovCat = patientPovCat & " AND ppd1.patient_pov_col = (SELECT MAX(patient_pov_col) FROM patient_poverty_detail WHERE patient_poverty_detail.patient_pov_row = ppd1.patient_pov_row ))))"
 
                 Results = Results & " Left JOIN " & patientPovCat & " as povertyCategory ON (patient.person_id = povertyCategory.person_id)"
             End If
