@@ -196,10 +196,10 @@ Partial Module modPatient
                 _povertyPcntSql += " AND afi.person_id = person.person_id   "
                 _povertyPcntSql += " AND ppd.patient_pov_col = 1 "
                 ' The percentage is income divided by the poverty amount, times 100, converted to
-                ' smallint. For example, an income of 30000 against an amount of 25000 gives 120.
+                ' int. For example, an income of 30000 against an amount of 25000 gives 120.
                 ' A null income counts as 0. A null amount counts as 1, so the income times 100 is
                 ' compared instead.
-                _povertyPcntSql += " AND (CONVERT(smallint,(isnull(afi.family_annual_income, 0)  / isnull(ppd.patient_pov_data, 1) * 100  )) )"
+                _povertyPcntSql += " AND (CONVERT(int,(isnull(afi.family_annual_income, 0)  / isnull(ppd.patient_pov_data, 1) * 100  )) )"
                 Select Case .Columns("PovertyPrcnt").FieldFilter_Renamed
                     Case ZALRONIXColumn.FieldFilter.Equals_Filter
                         ' Val reads the leading number and yields 0 for text that does not start
@@ -318,7 +318,7 @@ Partial Module modPatient
             End If
             ' This column is added whenever an operator is chosen, even when no value is entered.
             If .Columns("PovertyPrcnt").FieldFilter_Renamed > 0 Then
-                _columns += ",PovertyPrcnt smallint null"
+                _columns += ",PovertyPrcnt int null"
             End If
             If .Columns("patient_pov_cat").SQL.Length > 0 Then
                 _columns += ",patient_pov_cat varchar(100) null"

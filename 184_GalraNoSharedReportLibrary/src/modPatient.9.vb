@@ -47,10 +47,10 @@ Partial Module modPatient
 
             ' The poverty percentage is family annual income over the poverty figure times 100, so
             ' 30000 against 20000 gives 150. A missing income counts as 0 and a missing poverty
-            ' figure as 1. CONVERT to smallint raises an error once the result passes 32767.
+            ' figure as 1. The result is converted to int.
             If CInt(.Columns("PovertyPrcnt").FieldFilter_Renamed) > 0 Then
                 Dim PrvPovertyPrcnt As String
-                PrvPovertyPrcnt = "(SELECT p.person_id, CONVERT(smallint,(isnull(afi.family_annual_income, 0)  / isnull(ppd.patient_pov_data, 1) * 100  ))  PovertyPrcnt "
+                PrvPovertyPrcnt = "(SELECT p.person_id, CONVERT(int,(isnull(afi.family_annual_income, 0)  / isnull(ppd.patient_pov_data, 1) * 100  ))  PovertyPrcnt "
                 PrvPovertyPrcnt = PrvPovertyPrcnt & " FROM practice_person_family_info afi "
                 ' Family info is matched on the head of household, so every member of a household
                 ' gets that head's income and family size.

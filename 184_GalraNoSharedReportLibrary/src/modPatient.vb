@@ -7,10 +7,10 @@ Partial Module modPatient
 
     ''' <summary>
     ''' Income divided by the patient's poverty value, as a percentage: 30000 / 15000 * 100 = 200. A
-    ''' null income counts as 0 and a null poverty value as 1. The result must fit smallint, up to
-    ''' 32767.
+    ''' null income counts as 0 and a null poverty value as 1. The result must fit int, up to
+    ''' 2147483647.
     ''' </summary>
-    Private Const POVERTY_PERSENTAGE_FORMULA As String = "CONVERT(smallint,(isnull(afi.family_annual_income, 0)  / isnull(ppd.patient_pov_data, 1) * 100  ))"
+    Private Const POVERTY_PERSENTAGE_FORMULA As String = "CONVERT(int,(isnull(afi.family_annual_income, 0)  / isnull(ppd.patient_pov_data, 1) * 100  ))"
 
     Private mobjUtility As New Utility
 
@@ -125,6 +125,12 @@ Partial Module modPatient
                 End If
 
                 If Len(cTempTable.TabRestoreSQL_XREF) > 1 Then
+
+                    iNumTransTypes = iNumTransTypes + 1
+
+                End If
+
+                If Len(cTempTable.TabSQL) <= 1 AndAlso Len(cTempTable.TabSQL_XREF) > 1 Then
 
                     iNumTransTypes = iNumTransTypes + 1
 
