@@ -238,7 +238,7 @@ Module modSupport
         IndexShouldBeAt = itemToTop - visi
 
         ' Scrolling up with EnsureVisible leaves the item at the top edge.
-        If widget > itemToTop Then
+        If widget >= itemToTop Then
             lv.Items.Item(itemToTop).EnsureVisible
         Else
             ' The item is off the bottom, or fewer than a page of rows follow it. Making the row
