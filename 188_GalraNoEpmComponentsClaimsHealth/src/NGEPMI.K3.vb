@@ -16,7 +16,7 @@ Public Class NGEPMIK3Segment
 
     Public Property Required() As Boolean Implements _NGEPMIK3Segment.Required
         Get
-            Return String.Empty
+            Return False
         End Get
         Set(ByVal Value As Boolean)
 
