@@ -208,7 +208,7 @@ Public Class NGEPMCNM1OtherProvNonPerson
 
     Private ReadOnly Property _NGEPMINM1Segment_SegName As String Implements _NGEPMINM1Segment.SegName
         Get
-            _NGEPMINM1Segment_SegName = String.Empty
+            _NGEPMINM1Segment_SegName = "NM1"
         End Get
     End Property
 End Class
