@@ -203,7 +203,7 @@ Public Class NGEPMCNM1RenderingNonPerson
 
     Public ReadOnly Property _NGEPMINM1Segment_SegName() As String Implements _NGEPMINM1Segment.SegName
         Get
-            _NGEPMINM1Segment_SegName = String.Empty
+            _NGEPMINM1Segment_SegName = "NM1"
         End Get
     End Property
 
