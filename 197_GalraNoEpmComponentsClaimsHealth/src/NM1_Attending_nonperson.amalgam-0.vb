@@ -219,7 +219,7 @@ Public Class NGEPMCNM1AttendingNonPerson
 
     Private ReadOnly Property NGEPMINM1Segment_SegName() As String Implements _NGEPMINM1Segment.SegName
         Get
-            NGEPMINM1Segment_SegName = String.Empty
+            NGEPMINM1Segment_SegName = "NM1"
         End Get
     End Property
 
