@@ -193,9 +193,10 @@ Public Class MITAREXPreferences
         Dim oFrm As frmApptPref
         Dim oUserLocationFrm As frmUserLocationPrefs
 
-        ' This registration is paired with MMUnRegMe after the Select. An exception from a form's
-        ' Go leaves the Finally blocks to dispose the form, but MMUnRegMe is then not reached.
+        ' This registration is paired with MMUnRegMe after the Select. MMUnRegMe runs in a Finally,
+        ' so it is still reached when a form's Go throws.
         gcPlayBook.MMRegObject(Me)
+        Try
         ' Mode must be set before Go. A value that matches no case opens no dialog and only shows
         ' a message.
         Select Case meMode
@@ -263,7 +264,9 @@ Public Class MITAREXPreferences
                 gcMisc.ShowMessageBox("Preferences not properly called." & vbNewLine & gcMisc.ErrorContactMsg, Microsoft.VisualBasic.MsgBoxStyle.Exclamation, "")
         End Select
 
-        gcPlayBook.MMUnRegMe()
+        Finally
+            gcPlayBook.MMUnRegMe()
+        End Try
 
     End Sub
 
