@@ -227,12 +227,12 @@ Partial Friend Class frmUserPrefs
             .Sorted = False
             .Separator = ";"
             .ListItems.Add(-1, vbNullString, "<none>", vbNullString, Nothing, 0, False, True, Nothing, Nothing)
-            .ListItems.Add(-1, vbNullString, "Blue", vbNullString, Nothing, 0, False, True, Color.Blue.ToArgb, Nothing)
+            .ListItems.Add(-1, vbNullString, "Blue", vbNullString, Nothing, 0, False, True, ColorTranslator.ToOle(Color.Blue), Nothing)
             .ListItems.Add(-1, vbNullString, "Cyan", vbNullString, Nothing, 0, False, True, &H808000, Nothing)
             .ListItems.Add(-1, vbNullString, "Gold", vbNullString, Nothing, 0, False, True, &H2E9198, Nothing)
             .ListItems.Add(-1, vbNullString, "Green", vbNullString, Nothing, 0, False, True, &H8000, Nothing)
             .ListItems.Add(-1, vbNullString, "Magenta", vbNullString, Nothing, 0, False, True, &HC000C0, Nothing)
-            .ListItems.Add(-1, vbNullString, "Red", vbNullString, Nothing, 0, False, True, Color.Red.ToArgb, Nothing)
+            .ListItems.Add(-1, vbNullString, "Red", vbNullString, Nothing, 0, False, True, ColorTranslator.ToOle(Color.Red), Nothing)
         End With
     End Sub
     Private Sub PopulateTasksSortColCombo()
