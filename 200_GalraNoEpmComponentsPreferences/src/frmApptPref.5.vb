@@ -368,7 +368,7 @@ Partial Friend Class frmApptPref
         Dim sResourceID As String
         sResourceID = CStr(Trim(masSQLData(1, iRow)))
         For iClassCnt = 0 To iClassCount - 1
-          If .TextMatrix(iClassCnt, 0, Nothing) = sResourceID Then
+          If .TextMatrix(iClassCnt, 0, Nothing) = sResourceID AndAlso .TextMatrix(iClassCnt, 3, Nothing) = "C" Then
             .Checked(iClassCnt) = True
             Exit For
           End If
