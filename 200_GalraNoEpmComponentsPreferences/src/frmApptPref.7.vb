@@ -294,7 +294,7 @@ Partial Friend Class frmApptPref
                     siTooltipOrder = CShort(Strings.Left(viSQLResults, choice - 1))
                     With mclstCustomToolTips
                         For siCount = 0 To 93
-                            If siCount <> 48 Or (gcOdbc.GetPracticePref(PreferenceKeyID.Case_Description_Display_pref, False) And siTooltipOrder = 48) Then
+                            If siTooltipOrder <> 48 Or (gcOdbc.GetPracticePref(PreferenceKeyID.Case_Description_Display_pref, False) And siTooltipOrder = 48) Then
                                 ' Column 0 holds the numeric id written by AddItem, so the saved
                                 ' order is matched by id and not by label text.
                                 If .TextMatrix(siCount, 0) = CStr(siTooltipOrder) Then
