@@ -34,6 +34,8 @@ Friend Class frmCDCSchedule
 
     Private oMisc As MITAREXMisc
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Dim mbIsHidden As Boolean
     Dim mbInvalid As Boolean
     Dim msResult As Boolean
@@ -193,8 +195,8 @@ Friend Class frmCDCSchedule
         If Not mbDirty Then
             cmdCancel_Click(cmdCancel, New System.EventArgs())
         Else
-            msResult = mbDirty
             If mbFlag Then
+                msResult = mbDirty
                 ' mbDirty is cleared before Close so that FormClosing does not ask to save again.
                 mbDirty = False
                 Me.Close()
@@ -255,10 +257,10 @@ Friend Class frmCDCSchedule
 
             .Init()
             .Table = "imm_cdc_schedule"
-            ' This selects by the values loaded into the dialog and, unlike the update, does not
-            ' filter on practice_id.
+            ' This selects by the values loaded into the dialog and, like the update, filters on
+            ' practice_id.
             .Where = "WHERE vaccine_group = '" & gcOdbc.DBCheckSingleQuotes(msGroupName) & "' AND start_age = '" & gcOdbc.DBCheckSingleQuotes(msStartAge) & "' AND end_age = '" & _
-                     gcOdbc.DBCheckSingleQuotes(msEndAge) & "' AND sex = '" & gcOdbc.DBCheckSingleQuotes(msSex) & "' "
+                     gcOdbc.DBCheckSingleQuotes(msEndAge) & "' AND sex = '" & gcOdbc.DBCheckSingleQuotes(msSex) & "' AND practice_id = '" & gcOdbc.DBCheckSingleQuotes(msKeyID) & "' "
 
         End With
 
@@ -350,7 +352,11 @@ Friend Class frmCDCSchedule
         End With
 
         ' This depends on SetupImage having already put a bitmap in imgCDCSchedule.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgCDCSchedule.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgCDCSchedule.Image, System.Drawing.Bitmap).GetHicon
+        Using oIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(oIcon.Clone(), System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 
         ' The group list must be loaded before LoadCDCSchedule, because that method selects the
         ' group from the combo's items.
@@ -576,8 +582,8 @@ Friend Class frmCDCSchedule
             sSex = Trim(sData(4, i))
             sPracticeID = Trim(sData(5, i))
 
-            If sGroupName = groupName And iStartAge = startAge And iEndAge = endAge And sSex = sex Then
-                ' When the same entry is found and only the Hide box changed, the function returns
+            If sGroupName = groupName And iStartAge = startAge And iEndAge = endAge And sSex = sex And sPracticeID = msKeyID And meMode = FormModes.mmModeEdit AndAlso startAge = CInt(msStartAge) AndAlso endAge = CInt(msEndAge) AndAlso sex = msSex Then
+                ' When the entry being edited is found and only the Hide box changed, the function returns
                 ' False, so the hide toggle can be saved.
                 If mbHideDirtyFlag Then Exit Function
             End If
@@ -598,9 +604,9 @@ Friend Class frmCDCSchedule
                     startAge < iStartAge And endAge > iEndAge Or _
                     startAge > iStartAge And endAge < iEndAge Or _
                     (iEndAge > startAge) And (startAge > iStartAge) Or (iEndAge > endAge) And (endAge > iStartAge) Then
-                        ' In edit mode an overlap is never reported, so an entry being edited is
+                        ' In edit mode the stored row being edited is skipped, so the entry is
                         ' not rejected against its own stored row.
-                        If Not meMode = FormModes.mmModeEdit Then
+                        If Not (meMode = FormModes.mmModeEdit AndAlso iStartAge = CInt(msStartAge) AndAlso iEndAge = CInt(msEndAge) AndAlso sSex = msSex) Then
                             mbInvalid = True
                             bError = True
                             Exit For
@@ -614,14 +620,16 @@ Friend Class frmCDCSchedule
         IsCDCDuplicate = bError
 
         Exit Function
-' A database error is reported here and the function then returns False, so the caller goes on to
+' A database error is reported here and the function then returns True, so the caller does not
 ' save.
 DbErrorHandler:
         gcMisc.MMErrorMsg(Err(), TypeName(Me), "IsCDCDuplicate")
+        IsCDCDuplicate = True
     End Function
 
     Private Sub AddCDCSchedule()
         Dim bErrored As Boolean = False
+        mbFlag = True
         On Error GoTo DbErrorHandler
 
         With mcTrans
@@ -663,10 +671,12 @@ DbErrorHandler:
         Exit Sub
 DbErrorHandler:
         gcMisc.MMErrorMsg(Err(), TypeName(Me), "AddCDCSchedule")
+        mbFlag = False
     End Sub
 
     Private Sub UpdateCDCSchedule()
         Dim bErrored As Boolean = False
+        mbFlag = True
         On Error GoTo DbErrorHandler
 
         With mcTrans
@@ -708,6 +718,7 @@ DbErrorHandler:
         Exit Sub
 DbErrorHandler:
         gcMisc.MMErrorMsg(Err(), TypeName(Me), "UpdateCDCSchedule")
+        mbFlag = False
     End Sub
 
     Private Sub LoadCDCSchedule()
