@@ -13,9 +13,12 @@ Friend Class frmChgSeqOrder
     Dim mbDirty As Boolean
     Dim myMode As Byte
     Dim miSeq As Integer
+    Dim mbSaveFailed As Boolean
 
     Const mmNew As Byte = 1
     Const mmOpen As Byte = 2
+
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 
     Public Property Dirty() As Boolean
         Get
@@ -194,7 +197,9 @@ Friend Class frmChgSeqOrder
         GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdCancel, "")
 
         GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(imgIcon, "NEEDLE")
-        Me.Icon = Icon.FromHandle(CType(imgIcon.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgIcon.Image, Bitmap).GetHicon
+        Me.Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+        DestroyIcon(hIcon)
         mclstCPT4Codes = lstCPT4Codes
         With mclstCPT4Codes
             .SetDefault(lstCPT4Codes)
@@ -224,10 +229,10 @@ Friend Class frmChgSeqOrder
             .AddItem("Open...", 0, True, False, False)
             .AddItem("Delete...", 0, True, False, False)
 
-            ' Item indexes are 1-based. Open and Delete need at least one row.
+            ' Item indexes are 1-based. Open and Delete need a selected row.
             .Item(1).Enabled = True
-            .Item(2).Enabled = (mclstCPT4Codes.ListCount > 0)
-            .Item(3).Enabled = (mclstCPT4Codes.ListCount > 0)
+            .Item(2).Enabled = (mclstCPT4Codes.ListIndex > -1)
+            .Item(3).Enabled = (mclstCPT4Codes.ListIndex > -1)
 
             If cCtrl Is Nothing Then
                 iMenuItem = .PopupMenu(2, Nothing)
@@ -312,7 +317,7 @@ Friend Class frmChgSeqOrder
     End Sub
 
     ''' <summary>
-    ''' Assumes a row is selected. Both callers reach here only with rows present.
+    ''' Assumes a row is selected. Both callers reach here only with a row selected.
     ''' </summary>
     Private Sub OpenChgSeqRange()
         Dim v(,) As String
@@ -427,7 +432,9 @@ Friend Class frmChgSeqOrder
         If mbDirty Then
             ' The mode set in Go decides insert versus update, not whether a row now exists.
             If myMode = mmNew Then
+                mbSaveFailed = False
                 AddCPT4CodeRanges()
+                If mbSaveFailed Then Exit Sub
             Else
                 ModifyCPT4CodeRanges()
             End If
@@ -535,9 +542,10 @@ Friend Class frmChgSeqOrder
         oDbTrans = Nothing
 
         Exit Sub
-' Errors are reported here and not rethrown, so cmdOK_Click continues as if the save succeeded.
+' Errors are reported here and flagged in mbSaveFailed, so cmdOK_Click keeps the form open.
 GridHit_Error:
         gcMisc.MMErrorMsg(Err, TypeName(Me), "AddCPT4CodeRanges")
+        mbSaveFailed = True
     End Sub
 
     Private Sub lstCPT4Codes_MouseUp(ByRef Button As Short, ByRef Shift As Short, ByRef X As Single, ByRef Y As Single) Handles lstCPT4Codes.MouseUp
