@@ -21,6 +21,10 @@ Partial Public Class frmChgSeqOrderDtl
 	Private Const mmNew As Short = 1
 	Private Const mmModify As Short = 2
 
+	<System.Runtime.InteropServices.DllImport("user32.dll")> _
+	Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+	End Function
+
 	Public Sub Go()
 
 		' The mode comes from whether FromCode was set before Go, which overrides any value set
@@ -158,7 +162,7 @@ Partial Public Class frmChgSeqOrderDtl
 			Exit Sub
 		End If
 
-		If Not (ActiveControl.Name = "txtCode") Then
+		If Not (ActiveControl.Name = "txtCodeThruCpt") Then
 			txtCodeFromCpt.Focus()
 		End If
 
@@ -341,7 +345,7 @@ Partial Public Class frmChgSeqOrderDtl
             End If
 
             sReturn = gcOdbc.DBGetCodeFileDesc("mf_cpt4_code_mstr,description,cpt4_code_id", txtCodeThruCpt.Text, 0, Nothing)
-            If (sReturn = txtCodeThruCpt.Text) Then
+            If (txtCodeThruCpt.Text <> vbNullString) AndAlso (sReturn = txtCodeThruCpt.Text) Then
 
                 gcMisc.ShowMessageBox("Thru code not found.", MsgBoxStyle.Information, "")
                 If txtCodeThruCpt.Visible Then
@@ -359,8 +363,8 @@ Partial Public Class frmChgSeqOrderDtl
 				' reported as overlapping itself. msFromCode and msThruCode still hold the
 				' original codes here because MMUpdateCodes runs only after validation passes.
 				If Not ((msFromCode = masRanges(1, i)) And (msThruCode = masRanges(2, i))) Then
-					' These are string comparisons, not numeric ones, and only the entered from
-					' and thru codes are tested against each range.
+					' These are string comparisons, not numeric ones. The entered from and thru
+					' codes are tested against each range, as is an entered range holding its from code.
 					If ((txtCodeFromCpt.Text >= masRanges(1, i)) And (txtCodeFromCpt.Text <= masRanges(2, i))) Then
 
                         gcMisc.ShowMessageBox("The CPT4 range entered is in the range of another CPT4 code range.", MsgBoxStyle.Exclamation, "")
@@ -370,7 +374,7 @@ Partial Public Class frmChgSeqOrderDtl
 
 						ValidateData = False
 
-					ElseIf ((txtCodeThruCpt.Text >= masRanges(1, i)) And (txtCodeThruCpt.Text <= masRanges(2, i))) Then
+					ElseIf ((txtCodeThruCpt.Text >= masRanges(1, i)) And (txtCodeThruCpt.Text <= masRanges(2, i))) Or ((txtCodeFromCpt.Text <= masRanges(1, i)) And (txtCodeThruCpt.Text >= masRanges(1, i))) Then
                         gcMisc.ShowMessageBox("The CPT4 range entered is in the range of another CPT4 code range.", MsgBoxStyle.Exclamation, "")
 						If (txtCodeThruCpt.Visible And txtCodeThruCpt.Enabled) Then
                             txtCodeThruCpt.Focus()
@@ -402,7 +406,9 @@ Partial Public Class frmChgSeqOrderDtl
 			lblFromCPT.Text = "CPT4"
 			lblThruCPT.Text = "Thru CPT4"
 			Call SetupImage(imgCode, "NEEDLE")
-			.Icon = System.Drawing.Icon.FromHandle(CType(imgCode.Image, System.Drawing.Bitmap).GetHicon)
+			Dim hIcon As IntPtr = CType(imgCode.Image, System.Drawing.Bitmap).GetHicon
+			.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+			DestroyIcon(hIcon)
 		End With
 
 	End Sub
