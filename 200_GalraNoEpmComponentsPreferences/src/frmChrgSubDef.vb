@@ -34,6 +34,7 @@ Friend Class frmChrgSubDef
     Private moTrans(7) As Object
     Private miNumCols As Short
     Private mlNumRows As Integer
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 
     Public Property Dirty() As Boolean
         Get
@@ -107,7 +108,7 @@ Friend Class frmChrgSubDef
         iTop = (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height - frmIn.Height) \ 2
         iLeft = (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width - frmIn.Width) \ 2
         ' Centre the form
-        frmIn.SetBounds(CInt(Microsoft.VisualBasic.Compatibility.VB6.TwipsToPixelsX(iLeft)), CInt(Microsoft.VisualBasic.Compatibility.VB6.TwipsToPixelsY(iTop)), 0, 0, System.Windows.Forms.BoundsSpecified.X Or System.Windows.Forms.BoundsSpecified.Y)
+        frmIn.SetBounds(iLeft, iTop, 0, 0, System.Windows.Forms.BoundsSpecified.X Or System.Windows.Forms.BoundsSpecified.Y)
     End Sub
     Private Sub MMLoadControls()
         Dim retValue As Short
@@ -144,7 +145,9 @@ Friend Class frmChrgSubDef
         GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdCancel, "")
         GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(imgIcon, "interfaces")
         ' This depends on SetupImage having filled imgIcon.Image on the line above.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgIcon.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgIcon.Image, System.Drawing.Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
     End Sub
     Private Function ValidateData(ByRef bFlag As Boolean) As Boolean
         Dim mcFrame() As Object = Nothing
@@ -202,7 +205,7 @@ Friend Class frmChrgSubDef
                 moTrans(1) = cboExtSystem
                 moTrans(2) = cboChrgSubMethod
                 iRes = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
-                For iLoop = 1 To cboExtSystem.ListCount - 1
+                For iLoop = 0 To cboExtSystem.ListCount - 1
                     If cboExtSystem.ListItems.Item(iLoop).TagVariant.ToString = msExtSystem.ToString Then
                         cboExtSystem.List.Item(iLoop).Selected = True
                         Exit For
