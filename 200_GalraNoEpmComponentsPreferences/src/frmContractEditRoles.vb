@@ -20,6 +20,8 @@ Friend Class frmContractEditRoles
 	Private Const SC_CLOSE As Short = &HF060S
 	Private Const SC_TASKLIST As Short = &HF130S
 
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 	'--------------------------------------------------------------
 	'-- DECLARATIONS:                                            --
 	'--------------------------------------------------------------
@@ -211,7 +213,11 @@ Friend Class frmContractEditRoles
         '-- setup the images on the buttons
         MITAREXImages.SetupImage(imgCoach, "")
         ' The window icon is taken from the coach image, so SetupImage must run before this line.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(Me.imgCoach.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(Me.imgCoach.Image, System.Drawing.Bitmap).GetHicon
+        Using tmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(tmpIcon.Clone(), System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 
         '-- disable the ESCAPE key and X (close) button
         FormNoClose()
