@@ -56,6 +56,8 @@ Friend Class frmCustomChartDetail
     Private mbDefaultUserPrefMode As Boolean    'TTP 2947
     Private msKeyID As String
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Public Property Dirty() As Boolean
         Get
 
@@ -381,7 +383,9 @@ Trap:
         Images.MITAREXImages.SetupImage(imgForm, "ICSCUSTOMCHART")
         ' The icon is taken after the second SetupImage, so it uses the ICSCUSTOMCHART image, not
         ' PEOPLE.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgForm.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgForm.Image, System.Drawing.Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
         ' InitForm runs SQL("INIT") to cap the name length. LOAD then re-initialises mcTrans with
         ' its own columns.
