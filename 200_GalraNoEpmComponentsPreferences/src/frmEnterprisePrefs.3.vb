@@ -531,7 +531,7 @@ Partial Friend Class frmEnterprisePrefs
 			If (asVendorCode(1, 1) <> vbNullString) Then
 				sVendor1 = asVendorCode(1, 1)
 			End If
-			If (asVendorCode(1, 2) <> vbNullString) Then
+			If (iArrayNumRows > 1 AndAlso asVendorCode(1, 2) <> vbNullString) Then
 				sVendor2 = asVendorCode(1, 2)
 			End If
 			
