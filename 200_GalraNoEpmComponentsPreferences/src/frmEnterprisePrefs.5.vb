@@ -628,9 +628,10 @@ ErrorHandler:
 
         Dim sTmp As String
 
-        sTmp = (Me.BrowseFolder(Me.Handle.ToInt32, "C:\"))
+        Dim sDef As String = txtStoragePath.Text
+        sTmp = (Me.BrowseFolder(Me.Handle.ToInt32, sDef))
 
-        If sTmp <> vbNullString Then
+        If sTmp <> vbNullString AndAlso sTmp <> txtStoragePath.Text Then
             With txtStoragePath
                 .Text = sTmp
             End With
