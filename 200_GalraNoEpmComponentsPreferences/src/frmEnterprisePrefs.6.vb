@@ -140,18 +140,22 @@ Partial Friend Class frmEnterprisePrefs
         '***************************************************************************
 
         Dim tmpImage As System.Drawing.Image = New System.Drawing.Bitmap(1, 1)
+        Dim blankImage As System.Drawing.Image = tmpImage
+        Dim oldImage As System.Drawing.Image = Nothing
         ' Only slot 1 of each array is filled. Slot 0 stays Nothing.
         Dim moObjects(1) As Object
         Dim msObjectNames(1) As Object
         Dim msMessage As String = String.Empty
 
         Call GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(tmpImage, "REQUIREDTAB")
+        If Not blankImage Is tmpImage Then blankImage.Dispose()
 
         ValidateData = True
 
         If chkBatchTransaction.Checked = True Then
             moObjects(1) = txtBatchTransaction
             msObjectNames(1) = lblBatchTransaction
+            oldImage = tabEntity.TabPicture(0)
             If Not gcMisc.ValidateForm(moObjects, msObjectNames, bFlag) Then
                 ' Tab 0 shows the REQUIREDTAB image while the batch transaction value is invalid,
                 ' and the image is cleared once it passes.
@@ -163,10 +167,12 @@ Partial Friend Class frmEnterprisePrefs
                     ValidateData = True
                 End If
             End If
+            If Not oldImage Is Nothing AndAlso Not oldImage Is tmpImage Then oldImage.Dispose()
             ' The arrays are cleared so they no longer hold references to the form's controls.
             Array.Clear(moObjects, 0, moObjects.Length)
             Array.Clear(msObjectNames, 0, msObjectNames.Length)
         End If
+        If Not tabEntity.TabPicture(0) Is tmpImage Then tmpImage.Dispose()
     End Function
 
 
@@ -759,7 +765,6 @@ CheckValidChars_Error:
                                     End If
                                 End If
                             Else
-                                .TypePictPicture = Nothing
                                 .Col = 4
                                 .Row = _lRow
                                 .TypePictPicture = Nothing
