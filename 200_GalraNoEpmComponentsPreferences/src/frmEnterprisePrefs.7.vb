@@ -112,8 +112,8 @@ Partial Class frmEnterprisePrefs
   Private Sub sprCCProcessing_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles sprCCProcessing.Leave
     Dim gotFocus As New GalraNo.Epm.Components.UI.MITAREXSpread.SpreadLeaveCellArgs()
 
-    gotFocus.Col = sprClientDefined.ActiveCol
-    gotFocus.Row = sprClientDefined.ActiveRow
+    gotFocus.Col = sprCCProcessing.ActiveCol
+    gotFocus.Row = sprCCProcessing.ActiveRow
     sprCCProcessing_LeaveCell(sender, gotFocus)
   End Sub
 
