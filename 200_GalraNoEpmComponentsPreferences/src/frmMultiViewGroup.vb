@@ -17,6 +17,8 @@ Partial Friend Class frmMultiViewGroup
     Private miStatus As Short
     Private mbDirty As Boolean
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As System.IntPtr) As Boolean
+
     Public WriteOnly Property FormCaption() As String
         Set(ByVal Value As String)
             msFormCaption = Value
@@ -94,11 +96,14 @@ Partial Friend Class frmMultiViewGroup
     Private Sub frmMultiViewGroup_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
         ' - Displays the Mode
         With txtText
-            ' Runs on every activation, so the box is reset to Mode and fully selected, letting
+            ' Only the first activation sets the box to Mode and fully selects it, letting
             ' typing replace it.
-            .SelectionStart = 0
-            .Text = msMode
-            If VB.Len(.Text) > 0 Then .SelectionLength = VB.Len(.Text)
+            If Not mbDirty Then
+                mbDirty = True
+                .SelectionStart = 0
+                .Text = msMode
+                If VB.Len(.Text) > 0 Then .SelectionLength = VB.Len(.Text)
+            End If
             If .Enabled Then .Focus()
         End With
     End Sub
@@ -135,7 +140,11 @@ Partial Friend Class frmMultiViewGroup
         MITAREXImages.SetupCommandButton(cmdCancel, "")
         ' The window icon is built from the coach picture, so SetupImage must load a bitmap first
         ' or this cast fails.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgCoach.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As System.IntPtr = CType(imgCoach.Image, System.Drawing.Bitmap).GetHicon
+        Using oIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(oIcon.Clone, System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
         Me.Text = msFormCaption
 
         ' - Display Entry
@@ -154,12 +163,13 @@ Partial Friend Class frmMultiViewGroup
         Select Case UnloadMode
             ' Any real close reason, such as the title-bar close box, counts as Cancel.
             Case Is <> System.Windows.Forms.CloseReason.None
-                miStatus = 2
+                If Me.Visible Then miStatus = 2
                 Me.Hide()
         End Select
 
         ' Cleared so a later activation does not prefill the previous Mode.
         msMode = vbNullString
+        mbDirty = False
 
         eventArgs.Cancel = Cancel
     End Sub
