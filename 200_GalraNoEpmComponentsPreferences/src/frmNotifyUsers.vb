@@ -284,6 +284,7 @@ ErrHandler:
             ' that row is removed.
             If mclstMembers.ListCount > 0 Then Exit Sub
             For i = 0 To iRows - 1
+                If mclstMembers.ListCount > 0 Then Exit For
                 bAddThis = True
                 If .Selected(i) Then
                     If GetItemValue(1, i) <> vbNullString Then
@@ -294,7 +295,7 @@ ErrHandler:
                             .Table = "task_workgroup_mstr twm"
                             .Columns = "twm.workgroup_id,twm.workgroup_name "
                             .Where = "where twm.enterprise_id = '" & Replace(gcMisc.EnterpriseID, "'", "''") & "'" &
-                                    " and twm.practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "'" &
+                                    " and twm.practice_id = '" & Replace(gcMisc.MMGetCurrentComboValue(cboPractice, 1, cboPractice.ListIndex), "'", "''") & "'" &
                                     " and twm.workgroup_id = '" & Replace(GetItemValue(1, i), "'", "''") & "'"
                         End With
 
@@ -448,9 +449,15 @@ ErrHandler:
         If Not mbDirty Then
             'Do not save
             Call cmdCancel_Click(cmdCancel, New System.EventArgs())
+            Exit Sub
         End If
-        mfrmCaller.txtGroupToNotify.text = mclstMembers.TextMatrix(0, 1)
-        mfrmCaller.txtGroupToNotify.tag = mclstMembers.TextMatrix(0, 0)
+        If mclstMembers.ListCount > 0 Then
+            mfrmCaller.txtGroupToNotify.text = mclstMembers.TextMatrix(0, 1)
+            mfrmCaller.txtGroupToNotify.tag = mclstMembers.TextMatrix(0, 0)
+        Else
+            mfrmCaller.txtGroupToNotify.text = vbNullString
+            mfrmCaller.txtGroupToNotify.tag = vbNullString
+        End If
         ' Cleared before Close so FormClosing does not prompt again. It also tells FormClosing
         ' that the save path succeeded.
         mbDirty = False
