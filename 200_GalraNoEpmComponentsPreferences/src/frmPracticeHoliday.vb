@@ -35,6 +35,8 @@ Friend Class frmPracticeHoliday
     Private msResourceList As String
     Private msCategoryID As String
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Public Property Dirty() As Boolean
         Get
             Dirty = mbDirty
@@ -118,7 +120,7 @@ Friend Class frmPracticeHoliday
         iTop = (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height - frmIN.Height) \ 2
         iLeft = (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width - frmIN.Width) \ 2
 
-        frmIN.SetBounds(VB6.TwipsToPixelsX(CDbl(iLeft)), VB6.TwipsToPixelsY(CDbl(iTop)), 0, 0, System.Windows.Forms.BoundsSpecified.X Or System.Windows.Forms.BoundsSpecified.Y)
+        frmIN.SetBounds(iLeft, iTop, 0, 0, System.Windows.Forms.BoundsSpecified.X Or System.Windows.Forms.BoundsSpecified.Y)
 
 
     End Sub
@@ -176,7 +178,9 @@ Friend Class frmPracticeHoliday
         cboEndTime.Clear()
         Call gcMisc.CreateTimeCombo(cboStartTime, 5)
         Call gcMisc.CreateTimeCombo(cboEndTime, 5)
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgIcon.Image, System.Drawing.Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgIcon.Image, System.Drawing.Bitmap).GetHicon()
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
         With ctlHelp
             .Mode = 1
@@ -227,8 +231,14 @@ Friend Class frmPracticeHoliday
         End If
 
         If cboEndTime.Text <> vbNullString Then
-            lblEndTime.Font = VB6.FontChangeBold(lblEndTime.Font, False)
-            lblEndTime.ForeColor = System.Drawing.Color.FromName(gcMisc.mmEnabledText)
+            If cboStartTime.Text <> vbNullString And mmdtEndDate.Text = mmdtStartDate.Text And CStr(gcMisc.MMGetCurrentComboValue(cboEndTime, 1, cboEndTime.ListIndex)) <= CStr(gcMisc.MMGetCurrentComboValue(cboStartTime, 1, cboStartTime.ListIndex)) Then
+                bValid = False
+                lblEndTime.Font = VB6.FontChangeBold(lblEndTime.Font, True)
+                lblEndTime.ForeColor = System.Drawing.Color.Red
+            Else
+                lblEndTime.Font = VB6.FontChangeBold(lblEndTime.Font, False)
+                lblEndTime.ForeColor = System.Drawing.Color.FromName(gcMisc.mmEnabledText)
+            End If
         Else
             bValid = False
             lblEndTime.Font = VB6.FontChangeBold(lblEndTime.Font, True)
@@ -425,7 +435,7 @@ Friend Class frmPracticeHoliday
     Private Sub mmdtStartDate_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mmdtStartDate.Change
         mbDirty = True
 
-        If (mmdtEndDate.Text < mmdtStartDate.Text) Or (mmdtEndDate.RawData = vbNullString) Then
+        If (mmdtEndDate.RawData = vbNullString) OrElse (IsDate(mmdtStartDate.Text) AndAlso IsDate(mmdtEndDate.Text) AndAlso CDate(mmdtEndDate.Text) < CDate(mmdtStartDate.Text)) Then
             mmdtEndDate.Text = mmdtStartDate.Text
         End If
 
@@ -589,7 +599,7 @@ Friend Class frmPracticeHoliday
                     .Trans = "select"
                     .Table = "appt_templates"
                     .Columns = "template, daily_template_ind, interval, exception_ind, color_code"
-                    .Where = "where practice_id = '" & gcMisc.PracticeID & "' and appt_template_id = '" & dTemplateID & "'  and delete_ind <> 'N'"
+                    .Where = "where practice_id = '" & gcMisc.PracticeID & "' and appt_template_id = '" & dTemplateID & "'  and delete_ind = 'N'"
                 End With
                 iRetVal = gcMisc.Process(gcOdbc.DBLoadArray(mcTrans, aSQLExceptions, iMaxRowsExceptions, iNumRowsExceptions, Nothing))
 
@@ -618,7 +628,7 @@ Friend Class frmPracticeHoliday
                             & "daily_template_ind, notes, interval, delete_ind) values ('" _
                             & gcMisc.PracticeID & "', '" & dNewTemplateID & "', '" & dApptExcId & "', '" & gcOdbc.DBCheckSingleQuotes(VB.Trim(aSQLExceptions(5, 1))) & "','Y', " & sExiID & ", '" _
                             & gcOdbc.DBCheckSingleQuotes(VB.Trim(aSQLExceptions(2, 1))) & "', 'Template Exception created by " & gcOdbc.DBCheckSingleQuotes(txtDescription.Text) & " Practice Holiday.', '" _
-                            & gcOdbc.DBCheckSingleQuotes(VB.Trim(aSQLExceptions(3, 1))) & "', delete_ind )"
+                            & gcOdbc.DBCheckSingleQuotes(VB.Trim(aSQLExceptions(3, 1))) & "', 'N' )"
                     aSQL(1).Sql = SQL
                     aSQL(1).Signature = SignatureFormat.mmSig
                     iRetVal = gcMisc.Process(gcOdbc.DBExecManyTS(aSQL, False, False))
@@ -659,6 +669,8 @@ Friend Class frmPracticeHoliday
                     iRetVal = gcMisc.Process(gcOdbc.DBExecManyTS(aSQL, False, False))
 
                 End If
+
+                If CInt(iNumRowsExceptions) = 0 Then Continue For
 
                 If VB.Trim(aSQLExceptions(2, 1)) = "Y" Then
                     iNumWeeks = 1
@@ -892,7 +904,11 @@ Friend Class frmPracticeHoliday
 
         Next
 
+        aSQL = Nothing
+        Exit Sub
+
 LocalError:
+        gcMisc.MMErrorMsg(Err, TypeName(Me), "CreateTemplateExceptionsForHoliday")
         aSQL = Nothing
     End Sub
 End Class
