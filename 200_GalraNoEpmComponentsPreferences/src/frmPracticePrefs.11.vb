@@ -131,8 +131,8 @@ ErrorHandler:
 ExitSub:
         Exit Sub
 ErrorHandler:
-        ' Any error here ends the edit silently, with no error message, unlike the delete
-        ' routines.
+        ' Any error here ends the edit and shows an error message, like the delete routines.
+        gcMisc.MMErrorMsg(Err, TypeName(Me), "EditHoliday")
         Resume ExitSub
 
     End Sub
