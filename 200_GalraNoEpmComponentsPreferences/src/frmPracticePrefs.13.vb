@@ -168,13 +168,13 @@ ErrHandler:
 
             If msServiceCodes.Length > 255 Then
                 ' Each column holds up to 255 characters. A 600-character list is stored as
-                ' 255, 255 and 90 characters. The third part takes up to 256, and anything
-                ' past character 766 is not saved.
+                ' 255, 255 and 90 characters. The third part takes up to 255, and anything
+                ' past character 765 is not saved.
                 oServiceCodes(1) = Mid(msServiceCodes, 256, 255)
 
             End If
             If msServiceCodes.Length > 510 Then
-                oServiceCodes(2) = Mid(msServiceCodes, 511, 256)
+                oServiceCodes(2) = Mid(msServiceCodes, 511, 255)
 
             End If
 
