@@ -142,7 +142,7 @@ hError:
                 .Trans = "select distinct"
                 .Table = "lab_reports lr inner join report_printers rp on lr.printer_id = rp.id"
                 .VarColumns = " rp.alias, lr.printer_id  "
-                .Where = "where system_id = '" & cboOMReportSystem.ItemData(cboOMReportSystem.SelectedIndex) & "' and (practice_id = '" & gcMisc.PracticeID & "')"
+                .Where = "where system_id = '" & If(PreviousSystemID = Nothing, CStr(cboOMReportSystem.ItemData(cboOMReportSystem.SelectedIndex)), PreviousSystemID) & "' and (practice_id = '" & gcMisc.PracticeID & "')"
             End With
 
             ReDim moTrans(1)
