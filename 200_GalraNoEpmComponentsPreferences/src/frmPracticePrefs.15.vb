@@ -317,7 +317,7 @@ MMErrorHandler:
 	End Sub
 
 
-    Private Sub txtEMPIUrl_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDocuScanAgent.Change
+    Private Sub txtEMPIUrl_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtEMPIUrl.TextChanged
         If (mbLoading = False) Then
             Me.SetTabDirty(True)
         End If
