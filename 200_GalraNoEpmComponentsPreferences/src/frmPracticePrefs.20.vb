@@ -20,7 +20,7 @@ Partial Friend Class frmPracticePrefs
     With sprASRequire
       Dim i As Int16
       ' Column 1 is label text only, so its cells are locked against editing.
-      For i = 1 To 41
+      For i = 1 To 45
         .Col = 1
         .Row = i
         .Lock = True
