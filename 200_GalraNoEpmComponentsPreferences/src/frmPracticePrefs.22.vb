@@ -184,9 +184,9 @@ Partial Friend Class frmPracticePrefs
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
 
-            ' This handler passes the combo's Value to UseObject rather than the combo itself, as
-            ' the other Down-key handlers do.
-            modPreferences.gcEventSettings.UseObject(cboWLInterimApptCancelReason.Value, EventAction.eaSetObject, Nothing)
+            ' This handler passes the combo itself to UseObject, as the other Down-key handlers
+            ' do.
+            modPreferences.gcEventSettings.UseObject(cboWLInterimApptCancelReason, EventAction.eaSetObject, Nothing)
 
         End If
 
@@ -659,7 +659,7 @@ Partial Friend Class frmPracticePrefs
     'UPGRADE_WARNING: Event cboBudgetDunning.ClickEvent may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="AD380692-107C-476D-BAB5-26B19149C5E3"'
     Private Sub cboBudgetDunning_ClickEvent(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboBudgetDunning.ClickEvent
 
-        If Not mbLoading Then mabTabDirty(6) = True
+        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboBudgetDunning, EventAction.eaSetFocus, Nothing)
 
     End Sub
