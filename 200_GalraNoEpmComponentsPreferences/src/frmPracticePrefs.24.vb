@@ -833,9 +833,10 @@ Partial Friend Class frmPracticePrefs
             Print("no handle")
             Exit Sub
         End If
-        ' BrowseFolder returns the default on cancel, so a cancelled dialog writes C:\ into the
-        ' box.
-        mss = BrowseFolder(Me.Handle.ToInt32, "C:\")
+        ' BrowseFolder returns the default on cancel, so a cancelled dialog leaves the box as it
+        ' was.
+        mss = txtWebServiceExportPath.Text
+        mss = BrowseFolder(Me.Handle.ToInt32, mss)
         If mss <> vbNullString Then
             txtWebServiceExportPath.Text = mss
         End If
