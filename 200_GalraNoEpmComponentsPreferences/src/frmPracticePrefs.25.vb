@@ -431,6 +431,7 @@ ERROR_HANDLER:
 
         blnValid = gcMisc.ValidateForm(oreq, olab, False)
 
+        x.Dispose()
         x = Nothing
 
         ' Free resources
