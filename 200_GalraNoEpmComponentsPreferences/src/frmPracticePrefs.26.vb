@@ -156,7 +156,7 @@ Partial Friend Class frmPracticePrefs
                     gcMisc.ShowMessageBox( _
                            String.Format( _
                                     "The prefered performing entity '{0}' is being reset as it no longer exists in the selected entities. Please choose an appropriate preferred entity.", _
-                                    msPrefLabEntity), MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo)
+                                    msPrefLabEntity), MsgBoxStyle.OkOnly)
                 End If
             End If
             LoadSystemIDs()
@@ -188,7 +188,7 @@ Partial Friend Class frmPracticePrefs
                     gcMisc.ShowMessageBox( _
                            String.Format( _
                                     "The prefered performing entity '{0}' is being reset as it no longer exists in the selected entities. Please choose an appropriate preferred entity.", _
-                                    msPrefRadEntity), MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo)
+                                    msPrefRadEntity), MsgBoxStyle.OkOnly)
                 End If
             End If
             LoadSystemIDs()
