@@ -466,7 +466,7 @@ ErrForm:
                     ' Compared lowercased, so the two built-in names are refused in any casing.
                     If .CategoryName.ToLower = "adult" Or .CategoryName.ToLower = "pediatrics" Then
                         gcMisc.ShowMessageBox("'Adult' and 'Pediatrics' are GalraNo supplied favorite categories which cannot be renamed.", MsgBoxStyle.Information, "")
-                        Exit Sub
+                        GoTo CleanUp
                     End If
                     msOMOldCategoryName = .CategoryName
 
