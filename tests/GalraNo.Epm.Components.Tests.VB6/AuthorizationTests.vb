@@ -66,6 +66,49 @@ Public Class AuthorizationTests
         End Using
     End Sub
 
+    ' The authorisations offered for an encounter of the patient's insurance that has no charges yet (180's
+    ' MITAREXAuthorizations with the session's objects): of three in force on the encounter's date, the one with
+    ' procedure ranges is left out, the one with no number of encounters is not offered, and the one with
+    ' encounters left is offered.
+    <Fact>
+    Public Sub EncounterWithoutChargesIsOfferedTheAuthorisationWithEncountersLeft()
+        Using s As New EpmSession("9556")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Dim personPayer = Guid.NewGuid().ToString().ToUpper()
+            Dim encounter = Guid.NewGuid().ToString().ToUpper()
+            Dim auths = New String() {Guid.NewGuid().ToString().ToUpper(), Guid.NewGuid().ToString().ToUpper(), Guid.NewGuid().ToString().ToUpper()}
+            Try
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name) VALUES (@p0, 'Test Health Plan')", payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob) VALUES (@p0, @p1, @p2, 'Test Health Plan', '1')", personPayer, person, payer)
+                s.Exec("INSERT INTO patient_encounter (enc_id, practice_id, person_id, billable_ind, billable_timestamp) VALUES (CAST(@p0 AS uuid), @p1, CAST(@p2 AS uuid), 'Y', '2030-06-01')", encounter, s.PracticeId, person)
+                s.Exec("INSERT INTO authorizations (auth_code_id, auth_code, practice_id, person_id, insured_person_id, payer_id, person_payer_id, referral_ind, start_date, end_date, encounters) VALUES (@p0, 'A100', @p3, @p4, @p4, @p5, @p6, 'N', '20300101', '20301231', NULL), (@p1, 'A200', @p3, @p4, @p4, @p5, @p6, 'N', '20300101', '20301231', 3), (@p2, 'A300', @p3, @p4, @p4, @p5, @p6, 'N', '20300101', '20301231', NULL)", auths(0), auths(1), auths(2), s.PracticeId, person, payer, personPayer)
+                s.Exec("INSERT INTO auth_cpt4 (auth_code_id, practice_id, from_cpt4_code_id, to_cpt4_code_id, number_of_units) VALUES (@p0, @p1, '99201', '99215', 5)", auths(2), s.PracticeId)
+                Dim oAuth As New MITAREXAuthorizations(s.Misc, s.ODBC, s.PlayBook, s.EventSettings)
+                oAuth.PersonID = person
+                oAuth.InsuredPersonID = person
+                oAuth.PayerID = payer
+                oAuth.PersonPayerID = personPayer
+                Dim asCodes(,) As String = Nothing
+                Dim iCodes As Integer
+                Dim messages = EpmSession.Messages(
+                    Sub()
+                        oAuth.EncounterID = encounter
+                        iCodes = oAuth.MMGetAuthCodes(asCodes)
+                    End Sub)
+                Assert.Empty(messages)
+                Assert.Equal(1, iCodes)
+                Assert.Equal("A200", asCodes(1, 1))
+            Finally
+                s.Exec("DELETE FROM auth_cpt4 WHERE auth_code_id = @p0", auths(2))
+                s.Exec("DELETE FROM authorizations WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM patient_encounter WHERE enc_id = CAST(@p0 AS uuid)", encounter)
+                s.Exec("DELETE FROM person_payer WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+            End Try
+        End Using
+    End Sub
+
     ' Adding a new authorisation: the code comes in filled, and OK without an effective date is
     ' refused by the required-field check (nothing is saved); Cancel then closes the dialog.
     <Fact>
