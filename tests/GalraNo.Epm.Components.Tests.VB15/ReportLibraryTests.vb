@@ -21,6 +21,24 @@ Public Class ReportLibraryTests
         Assert.Equal(ZALRONIXColumn.FieldType.Text_Field, column.DataType)
     End Sub
 
+    ' Text keeps its exact characters through a save and load: an ampersand in SQL, and digits
+    ' with leading zeros in a text property.
+    <Fact>
+    Public Sub TextSurvivesXmlRoundTrip()
+        Dim source As Object = New ZALRONIXColumn With {
+            .TableName = "person",
+            .ColumnName = "007",
+            .SQL = "last_name = 'Smith & Sons'"}
+        Dim xml As String = New ZENREROXmlSerializer().SerializeObject(source)
+
+        Dim target As Object = New ZALRONIXColumn()
+        Assert.True(New ZENREROXmlSerializer().Deserialize(target, xml))
+
+        Dim column As ZALRONIXColumn = DirectCast(target, ZALRONIXColumn)
+        Assert.Equal("007", column.ColumnName)
+        Assert.Equal("last_name = 'Smith & Sons'", column.SQL)
+    End Sub
+
     ' The filter's WHERE comes from what was picked on a column: the operator and the value,
     ' quoted for text.
     <Fact>
@@ -35,6 +53,51 @@ Public Class ReportLibraryTests
 
         column.FieldFilter_Renamed = ZALRONIXColumn.FieldFilter.None_Filter
         Assert.Equal("", column.SQLWhere())
+    End Sub
+
+    ' A between filter on a number spans its From and To values, and a day filter on a
+    ' timestamp starts at midnight.
+    <Fact>
+    Public Sub RangeFiltersCoverTheirBounds()
+        Dim amount As New ZALRONIXColumn With {
+            .ColumnName = "amount",
+            .DataType = ZALRONIXColumn.FieldType.Numeric_Field,
+            .FieldFilter_Renamed = ZALRONIXColumn.FieldFilter.Between_Filter,
+            .FieldValueFrom = "5",
+            .FieldValueTo = "10"}
+        Assert.Equal(" isnull(convert(numeric, LTRIM(RTrim(amount))),0) >= 5 AND isnull(convert(numeric, LTRIM(RTrim(amount))),0) <= 10", amount.SQLWhere())
+
+        Dim created As New ZALRONIXColumn With {
+            .TableName = "person",
+            .ColumnName = "create_timestamp",
+            .DataType = ZALRONIXColumn.FieldType.DateTime_Field,
+            .FieldFilterDate_Renamed = ZALRONIXColumn.FieldFilterDate.On_Filter,
+            .FieldValue = "03/10/2025"}
+        Assert.Equal("person.create_timestamp >= '03/10/2025 0:00:00 AM' AND person.create_timestamp <= '03/10/2025 11:59:59 PM'", created.SQLWhere())
+    End Sub
+
+    ' A range typed as "from - to" splits at the dash between the values, also when the lower
+    ' value is negative.
+    <Fact>
+    Public Sub BetweenValueSplitsAtTheSeparatingDash()
+        Dim sFrom As String = "", sTo As String = ""
+        Assert.True(New Utility().ParseBetweenValue("-5 - 10", sFrom, sTo))
+        Assert.Equal("-5", sFrom)
+        Assert.Equal("10", sTo)
+    End Sub
+
+    ' Removing an element by reference drops it and its key; the others stay reachable by key.
+    <Fact>
+    Public Sub LogicalElementRemovedByReference()
+        Dim elements As New ZALRONIXLogicalElements()
+        Dim first = elements.Add("a = 1", ZALRONIXLogicalElement.LogicalOperator.Logical_AND)
+        Dim second = elements.Add("b = 2", ZALRONIXLogicalElement.LogicalOperator.Logical_OR)
+
+        elements.Remove(first)
+
+        Assert.Equal(1, elements.Count)
+        Assert.Same(second, elements.Item("b = 2"))
+        Assert.Equal(-1, elements.IndexOf(CObj("a = 1")))
     End Sub
 
     ' The report's definition text words each picked filter code.
