@@ -52,5 +52,8 @@ CREATE TABLE IF NOT EXISTS etransactions (
     resp_code                  varchar(20),
     cc_vendor_processor        varchar(10),
     cc_vendor_processor_name   varchar(40),
-    cc_vendor_sof_nbr          varchar(40)
+    cc_vendor_sof_nbr          varchar(40),
+    created_by                 integer,
+    modified_by                integer,
+    modify_timestamp           timestamp
 );
