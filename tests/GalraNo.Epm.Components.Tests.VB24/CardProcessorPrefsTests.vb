@@ -97,7 +97,8 @@ Public Class CardProcessorPrefsTests
     End Sub
 
     ' The vendors' names come from the card vendor codes (code_tables cc_vendor_name, in code order) when there are
-    ' any: the grid lists them and they are written to the enterprise's row as the screen opens.
+    ' any: the grid lists them and they are written to the enterprise's row as the screen opens. A single code names
+    ' the first vendor and leaves the second's name as it was.
     <Fact>
     Public Sub VendorNamesComeFromTheCodeTables()
         Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
@@ -115,6 +116,16 @@ Public Class CardProcessorPrefsTests
                 Assert.Null(eventError)
                 Assert.Equal(New String() {"Processor One/N/", "Processor Two/N/"}, listed)
                 Assert.Equal("Processor One/Processor Two", s.Value("SELECT cc_vendor_1_name || '/' || cc_vendor_2_name FROM enterprise_prefs WHERE enterprise_id = @p0", EnterpriseId))
+
+                s.Exec("DELETE FROM code_tables WHERE code_type = 'cc_vendor_name' AND code = '2'")
+                s.Exec("UPDATE enterprise_prefs SET cc_vendor_1_name = 'Old One', cc_vendor_2_name = 'Old Two' WHERE enterprise_id = @p0", EnterpriseId)
+                Open(s, Sub(form)
+                            listed = Rows(Member(form, "sprCCProcessing"))
+                            CType(Member(form, "cmdCancel"), Button).PerformClick()
+                        End Sub, eventError)
+                Assert.Null(eventError)
+                Assert.Equal(New String() {"Processor One/N/", "Old Two/N/"}, listed)
+                Assert.Equal("Processor One/Old Two", s.Value("SELECT cc_vendor_1_name || '/' || cc_vendor_2_name FROM enterprise_prefs WHERE enterprise_id = @p0", EnterpriseId))
             Finally
                 s.Exec("DELETE FROM code_tables WHERE code_type = 'cc_vendor_name' AND code IN ('1', '2')")
             End Try
