@@ -69,7 +69,8 @@ Public Class PreferencesTests
         Return messages
     End Function
 
-    ' The user's preferences are read into the screen and a change is saved to the user's row.
+    ' The user's preferences are read into the screen and a change is saved to the user's row. A task colour is
+    ' saved as the other colours of its list are, red + green*256 + blue*65536 (Blue is 16711680).
     <Fact>
     Public Sub UserPreferencesAreReadAndAChangeIsSaved()
         Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
@@ -83,12 +84,13 @@ Public Class PreferencesTests
                                     Sub(form)
                                         limit = CallByName(Member(form, "_spnLimit_5"), "Value", CallType.Get)
                                         CType(Member(form, "chkFeeTicketPreview"), CheckBox).CheckState = CheckState.Checked
+                                        CallByName(Member(form, "cboTasksColor"), "ListIndex", CallType.Let, 1)
                                         CType(Member(form, "cmdOK"), Button).PerformClick()
                                     End Sub, eventError)
                 Assert.Empty(messages)
                 Assert.Null(eventError)
                 Assert.Equal(300, CInt(limit))
-                Assert.Equal("Y/300/94401", s.Value("SELECT fee_ticket_preview_ind || '/' || people_lookup_limit || '/' || modified_by FROM epm_user_pref WHERE user_id = @p0", UserId))
+                Assert.Equal("Y/300/94401/16711680", s.Value("SELECT fee_ticket_preview_ind || '/' || people_lookup_limit || '/' || modified_by || '/' || tasks_forecolor FROM epm_user_pref WHERE user_id = @p0", UserId))
             Finally
                 s.Exec("DELETE FROM epm_user_pref WHERE user_id = @p0", UserId)
             End Try
