@@ -164,6 +164,37 @@ Public Class PracticePrefsTests
         End Using
     End Sub
 
+    ' A dunning library picked on the budget plans page, and nothing else changed: OK saves it to the practice's row.
+    <Fact>
+    Public Sub ABudgetDunningPickAloneIsSaved()
+        Using s = NewSession()
+            Const LibraryId As String = "f5930000-0000-0000-0000-0000000000d1"
+            Dim failure As Exception = Nothing
+            Try
+                s.Exec("INSERT INTO library_mstr (library_id, description, delete_ind, library_type) VALUES (@p0, 'Dunning 9593', 'N', 'BT')", New Guid(LibraryId))
+                s.Exec("INSERT INTO statement_library_mstr (statement_lib_id) VALUES (@p0)", LibraryId)
+                s.Exec("INSERT INTO practice_libraries (practice_id, library_id, library_type) VALUES (@p0, @p1, 'BT')", PracticeId, New Guid(LibraryId))
+                s.Open()
+                Dim messages = Open(s, Sub(form)
+                                           ShowPage(form, 6)
+                                           Dim dunning = Member(form, "cboBudgetDunning")
+                                           ' The library, after the list's "<none>".
+                                           CallByName(dunning, "ListIndex", CallType.Let, 1)
+                                           CallByName(dunning, "DoClick", CallType.Method)
+                                           CType(Member(form, "cmdOK"), Button).PerformClick()
+                                       End Sub, failure)
+                Assert.Null(failure)
+                Assert.Equal("", String.Join(" / ", messages))
+                Assert.Equal(LibraryId, CStr(s.Value("SELECT budget_dunning_mstr_id FROM practice_budget WHERE practice_id = @p0", PracticeId)), ignoreCase:=True)
+            Finally
+                Clean(s)
+                s.Exec("DELETE FROM practice_libraries WHERE practice_id = @p0", PracticeId)
+                s.Exec("DELETE FROM statement_library_mstr WHERE statement_lib_id = @p0", LibraryId)
+                s.Exec("DELETE FROM library_mstr WHERE library_id = @p0", New Guid(LibraryId))
+            End Try
+        End Using
+    End Sub
+
     ' An invalid NPI on the general page: OK gives the form's own message and saves nothing.
     <Fact>
     Public Sub AnInvalidNpiIsRefusedAndNothingIsSaved()
