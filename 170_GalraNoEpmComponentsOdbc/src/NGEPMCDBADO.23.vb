@@ -457,10 +457,10 @@ hError:
 			If sValue = vbNullString Then
 				GetDBFieldIsStringOrNull = sField & " IS NULL "
 			Else
-				GetDBFieldIsStringOrNull = sField & " = " & "'" & sValue & "' "
+				GetDBFieldIsStringOrNull = sField & " = " & "'" & Replace(sValue, "'", "''") & "' "
 			End If
 		Else
-			GetDBFieldIsStringOrNull = "isnull(" & sField & ",''" & ") = '" & sValue & "' "
+			GetDBFieldIsStringOrNull = "isnull(" & sField & ",''" & ") = '" & Replace(sValue, "'", "''") & "' "
 		End If
 	End Function
 
