@@ -109,6 +109,25 @@ Public Class DatabaseLayerTests
         Assert.Equal("Logon failed", row.GetString())
     End Sub
 
+    ' Text put into SQL as a literal: a plain-text value (format 4183, the 4000 group's siTEXTPLAIN) is quoted once,
+    ' and a compared value with an apostrophe keeps it inside the literal.
+    <Fact>
+    Public Sub TextLiteralsAreQuotedOnce()
+        Assert.Equal("'abc'", m_Db.FormatQuotes("abc", CType(4183, TransTypeFormat)))
+        Assert.Equal("isnull(description,'') = 'O''Brien' ", m_Db.GetDBFieldIsStringOrNull("description", "O'Brien"))
+    End Sub
+
+    ' The appointment number's update asked for as SQL only (exec flag False): the statement comes back, not the
+    ' conflict marker 9.
+    <Fact>
+    Public Sub AppointmentCounterUpdateSqlComesBackWhenNotRun()
+        m_Misc.SiteID = "000"
+        m_Misc.PracticeID = "9342"
+        Dim sql As String = m_Db.DBCounter(CounterType.ngCounterApptNbr, CounterMode.ngCounterModeGetUpdatesSQL, "0009342000000123", False)
+        Assert.StartsWith("UPDATE SYSTEM_COUNTERS", sql.ToUpper())
+        Assert.Contains("appt_nbr", sql)
+    End Sub
+
     <Fact>
     Public Sub DatabaseDateComesBack()
         Assert.Equal(DateTime.Now.ToString("MM/dd/yyyy"), m_Db.DBGetDateTime("MM/DD/YYYY"))
