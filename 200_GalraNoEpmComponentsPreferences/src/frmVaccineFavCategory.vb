@@ -28,6 +28,7 @@ Partial Friend Class frmVaccineFavCategory
     Private mcComboPass As UI.MITAREXComboEx = New UI.MITAREXComboEx
     Private meReturnCode As CodeListReturnCodes
     Private mcTrans As Odbc.MITAREXTransType = New Odbc.MITAREXTransType
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As System.IntPtr) As Boolean
     Private moTrans(7) As Object
     Private miNumCols As Short
     Private mlNumRows As Integer
@@ -122,7 +123,11 @@ Partial Friend Class frmVaccineFavCategory
 
         ' Must follow SetupImage, since the icon is built from the loaded bitmap; an empty image
         ' fails here.
-        Icon = System.Drawing.Icon.FromHandle(CType(imgIcon.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As System.IntPtr = CType(imgIcon.Image, System.Drawing.Bitmap).GetHicon
+        Using oIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Icon = CType(oIcon.Clone, System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 
     End Sub
 
