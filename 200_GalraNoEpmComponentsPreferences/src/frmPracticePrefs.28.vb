@@ -142,7 +142,7 @@ Partial Friend Class frmPracticePrefs
                 .Init()
                 ' IIf evaluates both arguments, so CreateGUID is called for every row, even rows
                 ' that already have an id in column 0.
-                .Sql = "INSERT INTO imm_vaccine_favorites (vaccine_favorite_id, vaccine_order_id, practice_id, location_id, category_name, cvx, cpt, vaccine_name) VALUES ('" & IIf(mclstOMVacFavorites.CellText(i, 0) = "", gcOdbc.CreateGUID(), gcOdbc.DBCheckSingleQuotes(mclstOMVacFavorites.CellText(i, 0))) & "', NULL" & ",'" & gcMisc.PracticeID & "', NULL, '" & gcOdbc.DBCheckSingleQuotes(newCategoryName) & "', " & FormatForDB(mclstOMVacFavorites.CellText(i, 3), False, True, False) & "," & FormatForDB(mclstOMVacFavorites.CellText(i, 5)) & "," & FormatForDB(mclstOMVacFavorites.CellText(i, 4)) & ")"
+                .Sql = "INSERT INTO imm_vaccine_favorites (vaccine_favorite_id, vaccine_order_id, practice_id, location_id, category_name, hicl_seqno, ng_icd, user_icd, cvx, cpt, vaccine_name) VALUES ('" & IIf(mclstOMVacFavorites.CellText(i, 0) = "", gcOdbc.CreateGUID(), gcOdbc.DBCheckSingleQuotes(mclstOMVacFavorites.CellText(i, 0))) & "', NULL" & ",'" & gcMisc.PracticeID & "', NULL, '" & gcOdbc.DBCheckSingleQuotes(newCategoryName) & "', " & FormatForDB(mclstOMVacFavorites.CellText(i, 8), True, True, False) & "," & FormatForDB(mclstOMVacFavorites.CellText(i, 6)) & "," & FormatForDB(mclstOMVacFavorites.CellText(i, 7)) & "," & FormatForDB(mclstOMVacFavorites.CellText(i, 3), False, True, False) & "," & FormatForDB(mclstOMVacFavorites.CellText(i, 5)) & "," & FormatForDB(mclstOMVacFavorites.CellText(i, 4)) & ")"
                 .Signature = CType(Odbc.SignatureFormat.Permanent, Short)
             End With
         Next
