@@ -395,6 +395,7 @@ Partial Friend Class frmPracticePrefs
 				LoadLetterPreferences(strLetterType, strDefaultFormID, aryData(i, 2))
 			Next
 		Catch ex As Exception
+			MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.Text)
 		End Try
 	End Sub
 
