@@ -372,8 +372,8 @@ Partial Friend Class frmPracticePrefs
 	Private Sub cboProcessor_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboProcessor.Change
 		If Not mbLoading Then mbDirty = True
 		' ItemData at the current ListIndex holds the processor id passed to
-		' SetPayProcVendorFields. A Change with no row selected reads ItemData at ListIndex -1.
-		Call SetPayProcVendorFields(CInt(cboProcessor.ItemData(cboProcessor.ListIndex)))
+		' SetPayProcVendorFields. A Change with no row selected leaves the vendor fields as they are.
+		If cboProcessor.ListIndex >= 0 Then Call SetPayProcVendorFields(CInt(cboProcessor.ItemData(cboProcessor.ListIndex)))
 	End Sub
 
 	Private Sub cboProcessor_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboProcessor.ClickEvent
