@@ -257,7 +257,7 @@ Partial Friend Class frmPracticePrefs
 	
 	Private Sub cboPrintOne_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboPrintOne.ClickEvent
 		
-		Call gcEventSettings.UseObject(cboStmtAging, EventAction.eaClick, Nothing)
+		Call gcEventSettings.UseObject(cboPrintOne, EventAction.eaClick, Nothing)
 		
 		If Not mbLoading Then  SetTabDirty(True)
 		
@@ -378,7 +378,7 @@ Partial Friend Class frmPracticePrefs
 			
 			' When processing is turned back on, vendor fields are refreshed from whatever
 			' processor is currently selected.
-			SetPayProcVendorFields(cboProcessor.ItemData(cboProcessor.ListIndex))
+			If cboProcessor.ListIndex >= 0 Then SetPayProcVendorFields(cboProcessor.ItemData(cboProcessor.ListIndex))
 			
 		End If
 		
