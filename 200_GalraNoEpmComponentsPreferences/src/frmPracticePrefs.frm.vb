@@ -233,13 +233,13 @@ DiaErr1:
             If mlNumRows > 0 Then
 
                 For lirowNo = 1 To mlNumRows
-                    ' The combo is picked by list position, so row liCount fills
-                    ' cboInput(liCount).
-                    For liCount1 = 0 To cboInput(liCount).ListCount - 1
+                    ' The combo is picked through SetNotprefIndex, so row liCount fills
+                    ' the control slot it maps to.
+                    For liCount1 = 0 To cboInput(SetNotprefIndex(liCount)).ListCount - 1
                         ' Selection is additive. Earlier selections are never cleared, and every
                         ' item whose text matches a saved method is ticked.
-                        If cboInput(liCount).Items(liCount1).Text = (lasPatientNotdata(1, lirowNo)) Then
-                            cboInput(liCount).Items(liCount1).Selected = True
+                        If cboInput(SetNotprefIndex(liCount)).Items(liCount1).Text = (lasPatientNotdata(1, lirowNo)) Then
+                            cboInput(SetNotprefIndex(liCount)).Items(liCount1).Selected = True
                         End If
                     Next
                 Next
