@@ -445,6 +445,7 @@ ErrorHandler:
 					.Selected(.ListCount - 1) = True
 			End Select
 			mbLocationsDirty = True
+			mbDirty = True
 		End With
 
 	End Sub
@@ -556,6 +557,7 @@ ErrorHandler:
 					.Selected(0) = True
 			End Select
 			mbLocationsDirty = True
+			mbDirty = True
 		End With
 
 	End Sub
