@@ -105,6 +105,7 @@ Partial Friend Class frmUserPrefs
 		' The Finally block makes sure the base Dispose still runs if freeing the grids or the
 		' static references throws.
 		Try
+			If Disposing Then
 			' The window is moved out of view before its grids are torn down, so any repaint
 			' during teardown happens off-screen.
 			Me.Location = New Point(-9999, -9999)
@@ -112,6 +113,7 @@ Partial Friend Class frmUserPrefs
 			sprAutoFlow(0).Dispose()
 			sprAutoFlow(1).Dispose()
 			sprWLMgrColumnDisplay.Dispose()
+			End If
 			' Clears static references tied to MITAREXPreferences for this form instance.
 			GalraNo.Shared.MemClean.Statics.Clean(GetType(MITAREXPreferences), Me)
 			' The components list is disposed only on an explicit Dispose, not when Disposing is
