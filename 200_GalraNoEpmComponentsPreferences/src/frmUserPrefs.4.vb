@@ -966,10 +966,10 @@ Partial Friend Class frmUserPrefs
                     .Columns &= " , use_default_rendering_prov_ind, retain_doctype_on_clear_ind, spool_each_page_ind, suspend_epm_emr_sync_ind "
                     .Columns &= " , single_patient_barcoding_ind, pad_mrn_barcode_ind, cache_ics_doc_types_ind, user_merchant_id, user_regkey_id, disable_auto_batch_secure_ind, toolbar_background  "
                     .Columns &= " , disable_annotation_save_ind, lkup_crsr_start_fld, display_claim_img_ind  , searchlist_refresh_ind, toolbar_small_ind, ics_signature_font, ics_signature_font_size, phonetic_search_ind, ics_new_search_ind "
-                    .Columns &= " , user_swipe_mid, user_non_swipe_mid, user_terminal_id, user_store_id "
+                    .Columns &= " , user_swipe_mid, user_non_swipe_mid, user_terminal_id, user_store_id, def_dx_category_ind, icd_category_id "
                     .Columns &= " , ac_rpt_main_title, ac_show_prac_title_ind, ac_show_rpt_type_ind, ac_show_date_ind, ac_show_target_enc_info_ind"
                     .VarColumns = "user_id, enc_display, tasks_sort_order"
-                    .VarColumns &= " ,viewer_fit_to_value,default_task_user_id,default_task_group_id,toolbar_annotation_1,toolbar_annotation_2,annotation_color, user_pref_id,use_default_rendering_prov_id,ics_signature_color"
+                    .VarColumns &= " ,viewer_fit_to_value,default_task_user_id,default_task_group_id,toolbar_annotation_1,toolbar_annotation_2,annotation_color, user_pref_id,use_default_rendering_prov_id,ics_signature_color, mail_default_outlook_ind"
                     .Signature = SignatureFormat.ngTimestampk
 
                     moTrans(1) = cboEditor
@@ -1068,11 +1068,14 @@ Partial Friend Class frmUserPrefs
                     moTrans(72) = txtUserETNoSwipeMID
                     moTrans(73) = txtUserETTerminalID
                     moTrans(74) = txtUserETStoreID
-                    moTrans(75) = txtRptMainTitle
-                    moTrans(76) = chkPracticeTitle
-                    moTrans(77) = chkReportType
-                    moTrans(78) = chkDateTime
-                    moTrans(79) = chkTargetEncInfo
+                    moTrans(75) = chkDiagCategory
+                    moTrans(76) = cboDiagCategory
+                    .FormatCol(76) = TransTypeFormat.ngString
+                    moTrans(77) = txtRptMainTitle
+                    moTrans(78) = chkPracticeTitle
+                    moTrans(79) = chkReportType
+                    moTrans(80) = chkDateTime
+                    moTrans(81) = chkTargetEncInfo
                 End With
                 'determine selected default assigned to
                 For Each tComboItem In cboUser.ListItems
@@ -1137,6 +1140,12 @@ Partial Friend Class frmUserPrefs
                 End If
 
                 mcTrans.Vars(10) = msKeyID   'used the user_pref_id to store the preference key id
+
+                If optDefaultMail(1).Checked = True Then
+                    mcTrans.Vars(13) = "Y"
+                Else
+                    mcTrans.Vars(13) = "N"
+                End If
 
                 mcTrans.Timestamp = msSaveTSUser
                 gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans))
