@@ -62,13 +62,13 @@ Partial Friend Class frmUserPrefs
                 .Trans = "SELECT"
                 .Table = "user_group_xref, gperms"
                 .Columns = "gperms.group_id"
-                ' With integer division in the database, perm_pos 300 gives gperms.seqno 300/251+1
+                ' With integer division in the database, perm_pos 300 gives gperms.seqno 300/250+1
                 ' = 2 and checks character 300-250*1+1 = 51 of info. A '_' there marks the group
                 ' as wanting Advisor use, and only groups the current user belongs to can match.
                 .Where = "WHERE user_group_xref.group_id = gperms.group_id " & _
                     " AND user_id = " & gcMisc.User & _
-                    " AND gperms.seqno = (" & lGroupSpot & "/" & GPERMS_ADVISOR_PERM_POS & ")+ 1 " & _
-                    " AND SUBSTRING(gperms.info, (" & lGroupSpot & "-(250*(" & lGroupSpot & "/" & GPERMS_ADVISOR_PERM_POS & "))) + 1, 1) = '_'" 'first possible permission sequence that wishes Advisor permissions.
+                    " AND gperms.seqno = (" & lGroupSpot & "/250)+ 1 " & _
+                    " AND SUBSTRING(gperms.info, (" & lGroupSpot & "-(250*(" & lGroupSpot & "/250))) + 1, 1) = '_'" 'first possible permission sequence that wishes Advisor permissions.
             End With
             'Has the permission to use Advisor capabilities from within ADVANCED capabilities.
             i = gcMisc.Process(gcOdbc.DBLoadArray(vQuery, colAdvisorGroups, lAdvisorRows, lAdvisorCount))
