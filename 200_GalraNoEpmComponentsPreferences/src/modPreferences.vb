@@ -537,7 +537,7 @@ CleanUp:
 		
 		If Updated Then ShowPrinterPopupMenu = True Else ShowPrinterPopupMenu = False
 		
-		Return Updated
+		GoTo CleanUp
 		
 ErrControl: 
 		gcMisc.MMErrorMsg(Err(), "ModPreferences.bas", "ShowPrinterPopupMenu")
