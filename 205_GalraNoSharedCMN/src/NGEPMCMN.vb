@@ -37,6 +37,7 @@ Public Class NGEPMCMN
     Dim msCMNId As String
     Dim msCmnFormNbr As String
     Dim msSelectedInsIndex As Integer
+    Dim miCMNFormIndex As Short = -1
     Dim msCMNfromSIM As String
     Dim asSQLData(,) As String = Nothing
     Dim iNumCols As Short
@@ -177,6 +178,8 @@ Public Class NGEPMCMN
             ' SELECT. forms(2) needs all three parts.
             Dim forms() As String = cboCMNFormnumber.SelectedItems(0).Text.Split(vbTab)
             Dim frmNum As String = Trim(forms(0))
+            Dim sPrevSIM As String = msCMNfromSIM
+            Dim sPrevCMNId As String = msCMNId
             msCMNfromSIM = Trim(forms(2))
             msCMNId = key
 
@@ -196,6 +199,9 @@ Public Class NGEPMCMN
             Else
                 If mbDirty Then
                     If Common.modCommon.gcMisc.ShowMessageBox("If you change the CMN form, all data entered on the existing CMN form will be lost. Are you sure you want to change the CMN form?", vbYesNo Or vbExclamation, "") <> vbYes Then
+                        msCMNfromSIM = sPrevSIM
+                        msCMNId = sPrevCMNId
+                        cboCMNFormnumber.SelectedIndex = miCMNFormIndex
                         Exit Sub
                     Else
                         mbDirty = False
@@ -209,6 +215,7 @@ Public Class NGEPMCMN
             'Hence the solution is to pad each tab in the cmn form number text with spaces.
             cboCMNFormnumber.CtlText = cboCMNFormnumber.CtlText.Replace(vbTab, vbTab & "     ")
             cboCMNFormnumber.SelectedIndex = index
+            miCMNFormIndex = index
 
             ' Loading a form is not a user edit. Dirty is reset so OK without changes writes
             ' nothing.
@@ -730,6 +737,7 @@ UI_ErrorHandler:
                                     .VarFormat(4) = TransTypeFormat.Str
                                 Case CStr(4)
                                     sprCmnQuestions.GetText(3, lRowRC, sAnswer)
+                                    If sAnswer = "11/11/1111" Then sAnswer = ""
                                     Call FormatDate(sAnswer)
                                     .Vars(1) = ""
                                     .VarFormat(1) = TransTypeFormat.Str
@@ -905,6 +913,7 @@ UI_ErrorHandler:
                                             .VarFormat(4) = TransTypeFormat.Str
                                         Case CStr(4)
                                             sprCmnQuestions.GetText(3, lRowRC, sAnswer)
+                                            If sAnswer = "11/11/1111" Then sAnswer = ""
                                             Call FormatDate(sAnswer)
                                             .Vars(1) = ""
                                             .VarFormat(1) = TransTypeFormat.Str
@@ -1192,11 +1201,11 @@ UI_ErrorHandler:
         Dim rowCount As Integer
 
         With Me.sprCmnQuestions
-            ' Saved answers are applied by position: answer row N goes to grid row N, and its type
-            ' is read from that grid row's hidden column 4. This relies on the saved answers,
-            ' ordered by question_order, lining up one to one with the questions loaded above.
+            ' Each saved answer is applied to the grid row with the same question number, and its
+            ' type is read from that grid row's hidden column 4.
             For lRowRC = 1 To lrows
-                rowCount = lRowRC
+                rowCount = FindQuestionRow(s1(1, lRowRC))
+                If rowCount = 0 Then Continue For
                 .Col = 3
                 .Row = rowCount
                 Me.sprCmnQuestions.GetText(4, rowCount, stemp)
@@ -1210,7 +1219,7 @@ UI_ErrorHandler:
                         ElseIf sAnswer.ToUpper = "N" Then
                             .SetText(3, rowCount, sMultipleAnswerOptions(2))
                         ElseIf sAnswer.ToUpper = "W" Then
-                            .SetText(3, lRowRC, sMultipleAnswerOptions(3))
+                            .SetText(3, rowCount, sMultipleAnswerOptions(3))
                         End If
                     Case "3"
                         .SetText(3, rowCount, s1(3, lRowRC))
@@ -1218,15 +1227,27 @@ UI_ErrorHandler:
                         Dim cmndate As String = s1(4, lRowRC)
                         ' cmn_date is stored as YYYYMMDD and shown as MM/DD/YYYY, so a stored
                         ' value needs at least eight characters.
-                        If cmndate.Length > 0 Then .SetText(3, lRowRC, String.Format("{0}/{1}/{2}", cmndate.Substring(4, 2), cmndate.Substring(6, 2), cmndate.Substring(0, 4)))
+                        If cmndate.Length > 0 Then .SetText(3, rowCount, String.Format("{0}/{1}/{2}", cmndate.Substring(4, 2), cmndate.Substring(6, 2), cmndate.Substring(0, 4)))
                     Case "5"
-                        .SetText(3, lRowRC, s1(5, lRowRC) & "%")
+                        .SetText(3, rowCount, s1(5, lRowRC) & "%")
                 End Select
             Next
 
             .SetActiveCell(3, 1)
         End With
     End Sub
+
+    Private Function FindQuestionRow(ByVal questionNbr As String) As Integer
+        Dim sNbr As String
+        For r As Integer = 1 To sprCmnQuestions.DataRowCnt()
+            sNbr = String.Empty
+            sprCmnQuestions.GetText(1, r, sNbr)
+            If Trim(sNbr) = Trim(questionNbr) Then
+                Return r
+            End If
+        Next
+        Return 0
+    End Function
 
     ''' <summary>
     ''' True when this encounter and payer already have a saved CMN with this form number, which is
@@ -1256,7 +1277,7 @@ UI_ErrorHandler:
         End With
     End Function
 
-    Private Sub txtCertificationDate_Change(ByVal sender As Object, ByVal e As EventArgs) Handles txtCertificationDate.Change
+    Private Sub txtCertificationDate_Change(ByVal sender As Object, ByVal e As EventArgs) Handles txtCertificationDate.Change, txtSigDate.Change, cboCertificationTyoe.Click, cboCertificationTyoe.Change
 
         ' Values set by code while loading do not count as edits.
         If mbLoading Then
@@ -1325,8 +1346,8 @@ UI_ErrorHandler:
     End Sub
 
     Private Sub cboOrderingProvider_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboOrderingProvider.Click
-        ' Index 0 is treated like no selection and clears ProviderID.
-        If cboOrderingProvider.SelectedIndex > 0 Then
+        ' No selection clears ProviderID.
+        If cboOrderingProvider.SelectedIndex >= 0 Then
             Dim sProviderId As String = cboOrderingProvider.SelectedItems(0).Key
             GetProviderID(sProviderId)
             mbDirty = True
@@ -1504,7 +1525,7 @@ UI_ErrorHandler:
             Exit Sub
         End If
 
-        ' Uses the originally loaded form when one was loaded, otherwise the current one. Both
+        ' Uses the originally loaded form and payer when known, otherwise the current ones. Both
         ' tables are cleared for this encounter and payer, and the dialog closes even when there
         ' is nothing to delete.
         cmnid = IIf(Not msOriginalCMNID = Nothing, msOriginalCMNID, msCMNId)
@@ -1516,13 +1537,13 @@ UI_ErrorHandler:
         If cmnid IsNot Nothing Then
             asTransTS(i) = New GalraNo.Epm.Components.Odbc.MITAREXTransTSType
             asTransTS(i).Sql = String.Format("DELETE FROM encounter_payer_cmn WHERE cmn_id = '{0}' AND person_payer_id = '{1}' AND person_id = '{2}' AND enc_id = '{3}'",
-                                              SqlText(cmnid), SqlText(msPersonPayerId), SqlText(msPersonId), SqlText(msEncId))
+                                              SqlText(cmnid), SqlText(IIf(Not msOriginalPersonPayerId = Nothing, msOriginalPersonPayerId, msPersonPayerId)), SqlText(msPersonId), SqlText(msEncId))
             i += 1
 
             'Delete from encounter_payer_cmn_qa
             asTransTS(i) = New GalraNo.Epm.Components.Odbc.MITAREXTransTSType
             asTransTS(i).Sql = String.Format("DELETE FROM encounter_payer_cmn_qa WHERE cmn_id = '{0}' AND enc_id = '{1}' AND person_payer_id = '{2}'",
-                                              SqlText(cmnid), SqlText(msEncId), SqlText(msPersonPayerId))
+                                              SqlText(cmnid), SqlText(msEncId), SqlText(IIf(Not msOriginalPersonPayerId = Nothing, msOriginalPersonPayerId, msPersonPayerId)))
             i += 1
 
             'Execute SQLs
@@ -1578,6 +1599,7 @@ UI_ErrorHandler:
     ''' <remarks></remarks>
     Private Sub txtnumber_TextChanged(sender As Object, e As EventArgs) Handles txtHeight.TextChanged, txtWeight.TextChanged
         Try
+            If Not mbLoading Then mbDirty = True
             ' The late-bound sender lets one handler serve both the height and the weight box.
             Dim txt As String = sender.Text
             ' keep only digits and periods
@@ -1604,6 +1626,7 @@ UI_ErrorHandler:
     Private Sub txtMaxMonths_TextChanged(sender As Object, e As EventArgs) Handles txtMaxMonths.TextChanged
 
         Try
+            If Not mbLoading Then mbDirty = True
             Dim val As String = sender.Text
             'Only allows whole numbers
             val = Regex.Replace(val, "[^0-9]", "")
@@ -1631,10 +1654,11 @@ UI_ErrorHandler:
         ' UPDATE, which deletes by the original payer id.
         If Common.modCommon.gcMisc.ShowMessageBox("This will delete all data associated with this CMN form for this encounter and payer. Are you sure you want to delete this data?", vbOKCancel Or vbExclamation Or vbDefaultButton2, "") = vbOK Then
             msPersonPayerId = cboIns.Items(cboIns.SelectedIndex).Key
+            msSelectedInsIndex = cboIns.SelectedIndex
         Else
             ' mbLoading keeps this handler from prompting again while the selection is set back.
             mbLoading = True
-            cboIns.SelectedIndex = 1
+            cboIns.SelectedIndex = msSelectedInsIndex
             mbLoading = False
         End If
     End Sub
