@@ -201,16 +201,16 @@ Partial Public Class MITAREXTaskAction
                     Dim NewDate As Date
                     ' The third and fourth values are read as yyyyMMdd and rearranged to
                     ' MM/dd/yyyy. Each must be at least 8 characters long, or Substring throws. A
-                    ' value that does not parse leaves the date at its default, whose month is 1.
+                    ' value that does not parse leaves the date at its default.
                     If IsDate(sPassedInParm3.Substring(4, 2) & "/" & sPassedInParm3.Substring(6, 2) & "/" & sPassedInParm3.Substring(0, 4)) Then
                         CurrDate = CDate(sPassedInParm3.Substring(4, 2) & "/" & sPassedInParm3.Substring(6, 2) & "/" & sPassedInParm3.Substring(0, 4))
                     End If
                     If IsDate(sPassedInParm4.Substring(4, 2) & "/" & sPassedInParm4.Substring(6, 2) & "/" & sPassedInParm4.Substring(0, 4)) Then
                         NewDate = CDate(sPassedInParm4.Substring(4, 2) & "/" & sPassedInParm4.Substring(6, 2) & "/" & sPassedInParm4.Substring(0, 4))
                     End If
-                    ' Only the month number is compared, so a move to the same month in another
-                    ' year does not count as a change.
-                    If Not CurrDate.Month = NewDate.Month Then
+                    ' The whole dates are compared, so any move to a different day counts as a
+                    ' change.
+                    If Not CurrDate.Date = NewDate.Date Then
                         bPass1 = True
                     End If
                 End If
