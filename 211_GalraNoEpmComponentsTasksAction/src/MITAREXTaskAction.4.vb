@@ -367,7 +367,12 @@ Partial Public Class MITAREXTaskAction
                         sParm1 = sValidArray(6, iSequence)
                         sParm2 = sValidArray(7, iSequence)
                         sParm3 = sValidArray(8, iSequence)
-                    ElseIf eTaskActionID = TaskActions.mmCheckPaymentFinRenCPT4 Or eTaskActionID = TaskActions.mmCheckPaymentReasonSIMFin Then
+                    ElseIf eTaskActionID = TaskActions.mmCheckPaymentFinRenCPT4 Then
+                        sParm1 = sValidArray(6, iSequence)
+                        sParm2 = sValidArray(7, iSequence)
+                        sParm3 = sValidArray(8, iSequence)
+                        sParm4 = sValidArray(9, iSequence)
+                    ElseIf eTaskActionID = TaskActions.mmCheckPaymentReasonSIMFin Then
                         sParm1 = sValidArray(6, iSequence)
                         sParm2 = sValidArray(7, iSequence)
                         sParm3 = sValidArray(8, iSequence)
