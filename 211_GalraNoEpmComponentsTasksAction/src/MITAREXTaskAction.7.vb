@@ -155,7 +155,7 @@ Partial Public Class MITAREXTaskAction
 					Case ActionEncChangeType.ngEncChangeVoid
 						' The void case builds its own subject, restarting from "RETURNED " when
 						' returned.
-						If bReturned Then sLogNotice = "RETURNED "
+						sLogNotice = If(bReturned, "RETURNED ", String.Empty)
 						sLogNotice = sLogNotice & "Encounter Void Approval Task - Practice: " & arrData(7, 1) & _
 							" / Location: " & arrData(6, 1) & _
 							" / Encounter Nbr: " & arrData(5, 1) & _
