@@ -135,7 +135,8 @@ Partial Public Class MITAREXTaskAction
             Case "A"
                 GetAccountKeyData(sSourceID, sSource2ID, sSource3ID, sTransNbr)
                 ProcessTaskAction(sSourceID, sSource2ID, sSource3ID, TaskActions.mmCollectionLetterPrinted,
-                                  sTransNbr)
+                                  Nothing, Nothing, Nothing, Nothing,
+                                  Nothing, Nothing, Nothing, Nothing, sTransNbr)
             Case "V", "C"
                 With oTrans
                     .Init()
@@ -240,7 +241,7 @@ Partial Public Class MITAREXTaskAction
             sSource2ID = sSaveSource2ID
             sSource3ID = sSaveSource3ID
             ProcessTaskAction(sSource1ID, sSource2ID, sSource3ID, TaskActions.mmReasonCodeUsedOnPostedTranPayment,
-                              sReasonCodeID, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
+                              "C", sReasonCodeID, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
                               sSourceNbr, Nothing,
                               Nothing, Nothing,
                               sRsnCodeRespPayer)
