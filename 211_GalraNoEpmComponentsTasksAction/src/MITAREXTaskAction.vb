@@ -453,7 +453,9 @@ Partial Public Class MITAREXTaskAction
 
             iRet = gcMisc.Process(gcODBC.DBLoadArray(oODBCRet, sSQLRet, iRetries, iRows))
 
-            sPersonID = Trim(sSQLRet(1, 1))
+            If iRows > 0 Then
+                sPersonID = Trim(sSQLRet(1, 1))
+            End If
 
         End With
 
