@@ -59,7 +59,7 @@ Module modODBCLayer
                 sWinDir = Trim(Left(sFileName.Value, InStr(sFileName.Value, vbNullChar) - 1)) & "\" & ngINIFileName
                 gsINIFileName = ngINIFileName
             Else
-                gcMisc.ShowMessageBox("Unable to locate " & sWinDir & ".", MsgBoxStyle.Critical, "Task Action")
+                gcMisc.ShowMessageBox("Unable to locate " & ngINIFileName & ".", MsgBoxStyle.Critical, "Task Action")
                 Exit Function
             End If
 
@@ -132,6 +132,7 @@ Module modODBCLayer
 Handler:
         ' Any runtime error disconnects and clears both shared objects, after which MMDllSet
         ' returns False.
+        InitODBC = False
         ExitApp()
 
     End Function
