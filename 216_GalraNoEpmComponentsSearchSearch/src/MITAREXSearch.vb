@@ -1392,7 +1392,7 @@ Partial Public Class MITAREXSearch
                 mobjListBox.IgnoreSearchEvents = value
             Else
                 'for no-autoDropDown
-                mobjListBox.IgnoreSearchEvents = value
+                If mcListBox IsNot Nothing Then mcListBox.IgnoreSearchEvents = value
             End If
         End Set
     End Property
@@ -1455,6 +1455,8 @@ Partial Public Class MITAREXSearch
         Dim rect As New Rectangle(8, 8, 16, 16)
 
         Dim cropImage As Bitmap = bmpTemp.Clone(rect, bmpTemp.PixelFormat)
+        bmpTemp.Dispose()
+        pRiskDiag.Dispose()
         pRiskDiag = cropImage
         '****************************************************************************************************
 
@@ -1883,7 +1885,7 @@ Partial Public Class MITAREXSearch
                 ' TransWhereBase is used as is here, so it must carry its own "Where".
                 mcTrans.Where = msTransWhereBase
                 If mbTransUnion Then
-                    sWhereBase2 = " Union Select Count(*) From " & msTransTables2 & " "
+                    sWhereBase2 = " Union All Select Count(*) From " & msTransTables2 & " "
                     mcTrans.Where = mcTrans.Where & sWhereBase2
                     If Len(msTransWhereBase2) > 0 Then
                         mcTrans.Where = mcTrans.Where & msTransWhereBase2
@@ -1891,7 +1893,7 @@ Partial Public Class MITAREXSearch
                 End If
                 'Count of primary and 2nd Table
                 If mbTransUnion2 Then
-                    sWhereBase2 = " Union Select Count(*) From " & msTransTables3 & " "
+                    sWhereBase2 = " Union All Select Count(*) From " & msTransTables3 & " "
                     mcTrans.Where = mcTrans.Where & sWhereBase2
                     If Len(msTransWhereBase3) > 0 Then
                         mcTrans.Where = mcTrans.Where & msTransWhereBase3
@@ -1999,7 +2001,7 @@ Partial Public Class MITAREXSearch
 
                     With mctlSpread
 
-                        .MaxRows = .MaxRows + monitor_iCount                    ' Set total rows
+                        .MaxRows = .MaxRows + (monitor_iCount * 2)              ' Set total rows
                         For spread_iCount = 1 To monitor_iCount
 
                             ' Each result row takes two spread rows: this one for Non-Facility
@@ -2451,7 +2453,8 @@ Partial Public Class MITAREXSearch
                         ' the old list. After the new query the matching row is selected once and
                         ' the flag is cleared.
                         If msReload Then
-                            mobjListBox.Selected(mcListBox.SearchList(mobjListBox.ListIndex, miSearchColumn, msSearchText, Nothing)) = True
+                            Dim iFound As Integer = mcListBox.SearchList(mobjListBox.ListIndex, miSearchColumn, msSearchText, Nothing)
+                            If iFound >= 0 Then mobjListBox.Selected(iFound) = True
                             msReload = False
                         End If
                         Me.UpdateText()
@@ -3570,7 +3573,7 @@ Partial Public Class MITAREXSearch
             If lRow >= 0 Then
                 ' When the row was found by another column, msSearchText becomes that row's text
                 ' in the search column, so later completion uses it.
-                If iSearchColumn <> miSearchColumn Then msSearchText = Me.TextMatrix(Me.ListIndex, miSearchColumn)
+                If iSearchColumn <> miSearchColumn Then msSearchText = Me.TextMatrix(lRow, miSearchColumn)
             Else
                 msSearchText = Nothing
             End If
