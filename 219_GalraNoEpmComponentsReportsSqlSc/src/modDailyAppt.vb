@@ -518,7 +518,7 @@ Module modDailyAppt
                         "WHEN (SUBSTRING(contact_seq,5,1)='S' AND LEN(RTRIM(ISNULL(per.sec_home_phone,''))) > 0) THEN 5 " & _
                         "WHEN (SUBSTRING(contact_seq,6,1)='S' AND LEN(RTRIM(ISNULL(per.sec_home_phone,''))) > 0) THEN 6 " & _
                         "ELSE NULL END, " & _
-                        "CASE WHEN (SUBSTRING(contact_seq,1,1)='E') THEN 1 " & _
+                        "CASE WHEN (SUBSTRING(contact_seq,1,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 1 " & _
                         "WHEN (SUBSTRING(contact_seq,2,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 2 " & _
                         "WHEN (SUBSTRING(contact_seq,3,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 3 " & _
                         "WHEN (SUBSTRING(contact_seq,4,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 4 " & _
@@ -538,7 +538,7 @@ Module modDailyAppt
                         "Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " & _
                         ",patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, ap.appt_date) - CASE WHEN (DAY(per.date_of_birth) > DAY(ap.appt_date)) THEN 1 ElSE 0 END, " & _
                         "null, null, null, null,null,null ,null,null,null,null, 'Not Enrolled' , null,per.cell_phone,per.cell_phone_comment," & _
-                        "CASE WHEN (SUBSTRING(contact_seq,1,1)='C') THEN 1 " & _
+                        "CASE WHEN (SUBSTRING(contact_seq,1,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 1 " & _
                         "WHEN (SUBSTRING(contact_seq,2,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 2 " & _
                         "WHEN (SUBSTRING(contact_seq,3,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 3 " & _
                         "WHEN (SUBSTRING(contact_seq,4,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 4 " & _
