@@ -48,7 +48,7 @@ Module modEventChain
 		
 		'Create the temp table
         Dim Sql As String
-        Sql = gcODBC.CreateTempTableConversion(ayTempTblName, Nothing) & " (description varchar(30) null, event_chain_id uniqueidentifier null, chain_short char(3) null, mod_event_seq_ind char(1) null, details varchar(255) null, event_id uniqueidentifier not null)" & gcODBC.CreateTempTableOnCommitPreserveRows()
+        Sql = gcODBC.CreateTempTableConversion(ayTempTblName, Nothing) & " (description varchar(30) null, event_chain_id uniqueidentifier null, chain_short char(3) null, mod_event_seq_ind char(1) null, details varchar(255) null, event_id uniqueidentifier null)" & gcODBC.CreateTempTableOnCommitPreserveRows()
 		iTransPos = 1
 		gacTransTS(iTransPos).Sql = Sql
 		
