@@ -297,8 +297,8 @@ Module modKeptApptNoChg
             "ap.work_extension, " &
             "ap.rendering_provider_id, " &
             "ap.refer_provider_id, " &
-            "refer_provider_name, " &
             "'', " &
+            "refer_provider_name, " &
             "ap.user_defined1, " &
             "ap.user_defined2, " &
             "ap.confirm_ind, " &
@@ -409,8 +409,8 @@ Module modKeptApptNoChg
             "ap.work_extension, " &
             "ap.rendering_provider_id, " &
             "ap.refer_provider_id, " &
-            "refer_provider_name, " &
             "'', " &
+            "refer_provider_name, " &
             "ap.user_defined1, " &
             "ap.user_defined2, " &
             "ap.confirm_ind, " &
@@ -1124,7 +1124,7 @@ Module modKeptApptNoChg
                  "WHEN (SUBSTRING(contact_seq,6,1)='S' AND LEN(RTRIM(ISNULL(per.sec_home_phone,''))) > 0) THEN 6 " &
                  "ELSE NULL " &
                  "END~ " &
-                 "email_address_seq=CASE WHEN (SUBSTRING(contact_seq,1,1)='E') THEN 1 " &
+                 "email_address_seq=CASE WHEN (SUBSTRING(contact_seq,1,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 1 " &
                  "WHEN (SUBSTRING(contact_seq,2,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 2 " &
                  "WHEN (SUBSTRING(contact_seq,3,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 3 " &
                  "WHEN (SUBSTRING(contact_seq,4,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 4 " &
@@ -1132,7 +1132,7 @@ Module modKeptApptNoChg
                  "WHEN (SUBSTRING(contact_seq,6,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 6  " &
                  "ELSE NULL" & "" & " " &
                  "END~ " &
-                  "cell_phone_seq=CASE WHEN (SUBSTRING(contact_seq,1,1)='C') THEN 1 " &
+                  "cell_phone_seq=CASE WHEN (SUBSTRING(contact_seq,1,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 1 " &
                   "WHEN (SUBSTRING(contact_seq,2,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 2 " &
                   "WHEN (SUBSTRING(contact_seq,3,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 3 " &
                   "WHEN (SUBSTRING(contact_seq,4,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 4 " &
