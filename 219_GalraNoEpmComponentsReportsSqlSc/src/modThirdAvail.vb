@@ -192,7 +192,7 @@ Module modThirdAvail
             .Init()
             .Trans = "SELECT"
             .Table = sFAName & " fin "
-            .Columns = "resource_name, location_subgrouping1_desc, location_subgrouping2_desc, location_name, event, appt_date, avail_days, location_id "     'NGA 48, 49, 51
+            .Columns = "resource_desc, location_subgrouping1_desc, location_subgrouping2_desc, location_name, event, appt_date, avail_days, location_id "     'NGA 48, 49, 51
             .Where = Nothing
             ' The first three sort keys agree with the SortOrder values 1 (Loc Name), 2 (Res Name)
             ' and 3 (Event) on the columns below.
