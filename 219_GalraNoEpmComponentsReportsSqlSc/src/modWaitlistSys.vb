@@ -119,7 +119,7 @@ Module modWaitlistSys
         sSQL = sSQL & "FROM patient_encounter pe "
         sSQL = sSQL & "WHERE pe.practice_id = " & sTmp & ".practice_id AND " & "pe.person_id = " & sTmp & ".person_id "
 
-        sSQL = sSQL & " AND convert(char(8), pe.enc_timestamp, 112) < " & sTmp & ".interim_appt_date "
+        sSQL = sSQL & " AND convert(char(8), pe.enc_timestamp, 112) < " & sTmp & ".appt_date "
         sSQL = sSQL & "ORDER BY enc_timestamp DESC)"
 
         'update statement
@@ -136,7 +136,7 @@ Module modWaitlistSys
         sSQL = sSQL & "INNER JOIN location_mstr lm on pe.location_id = lm.location_id "
         sSQL = sSQL & "WHERE pe.practice_id = " & sTmp & ".practice_id AND " & "pe.person_id = " & sTmp & ".person_id "
 
-        sSQL = sSQL & " AND convert(char(8), pe.enc_timestamp, 112) < " & sTmp & ".interim_appt_date "
+        sSQL = sSQL & " AND convert(char(8), pe.enc_timestamp, 112) < " & sTmp & ".appt_date "
         sSQL = sSQL & "ORDER BY enc_timestamp DESC)"
 
         'update statement
@@ -152,7 +152,7 @@ Module modWaitlistSys
             .Trans = "select"
             .Table = sTmp
             .Columns = "practice_name, first_name, middle_name, " & "last_name, address_line_1, address_line_2, city, " & "state, zip, county_desc, home_phone, day_phone, " & "day_phone_ext, event, location_desc, resource_desc, " & "begindate, enddate, appt_date, appt_time, " & "practice_id, waitlist_id,  event_id, location_id, " & "resource_id, last_visit_date, last_visit_loc_name "
-            .OrderBy = "order by practice_name, plan_name, last_name"
+            .OrderBy = "order by practice_name, last_name"
 
             .FormatCol(2) = 16
             .FormatCol(5) = 77
