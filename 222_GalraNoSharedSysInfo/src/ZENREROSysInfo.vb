@@ -185,7 +185,7 @@ Public Class ZENREROSysInfo
 					' Windows 95 non supported OS
 					msOS = "Windows 95"
 					meOSID = OperatingSystem.ngWindows95
-				ElseIf msMajorVersion = 4 And msMinorVersion > 0 Then 
+				ElseIf msMajorVersion = 4 And msMinorVersion > 0 And msMinorVersion <> 90 Then 
 					' Windows 98 non supported OS
 					msOS = "Windows 98"
 					meOSID = OperatingSystem.ngWindows98
