@@ -447,7 +447,7 @@ L1:
             msTotalClaimChargeAmt = MMSetTextFromNode(oTSNode)
             oTSNode = TSnode.SelectSingleNode(".//CLAIM_PAYMENT_AMOUNT")
             msClaimPayment = MMSetTextFromNode(oTSNode)
-            oTSNode = TSnode.SelectSingleNode(".//CLAIM_STATUS_CATEGORY_CODE")
+            oTSNode = TSnode.SelectSingleNode(".//PAYMENT_DATE")
             msPaymentDate = MMSetTextFromNode(oTSNode)
             oTSNode = TSnode.SelectSingleNode(".//PAYMENT_METHOD")
             msPaymentMethod = MMSetTextFromNode(oTSNode)
@@ -541,11 +541,11 @@ L1:
                     End If
                     .Vars(14) = msCheckNbr
                     .Vars(15) = msBillingType
-                    .Vars(16) = msMemberIDNbr
+                    .Vars(16) = msMedRecIDNbr
                     .Vars(17) = sClaimID
                     .VarFormat(17) = TransTypeFormat.mmFormatText
                     .Vars(18) = msTextMessage
-                    .Vars(19) = sClaimStatusArchiveID
+                    .Vars(19) = msTransactionGuid
                     .VarFormat(19) = TransTypeFormat.mmFormatText
                     .Signature = SignatureFormat.mmSigNone
                 End With
@@ -589,7 +589,7 @@ L1:
                             oNode = lineItemInfo.SelectSingleNode(".//VALUE")
                             msValue = MMSetTextFromNode(oNode)
                             oNode = lineItemInfo.SelectSingleNode(".//CHARGE_AMOUNT")
-                            msValue = MMSetTextFromNode(oNode)
+                            msLineItemChargeAmount = MMSetTextFromNode(oNode)
                             oNode = lineItemInfo.SelectSingleNode(".//CLAIM_STATUS_CAT_CD")
                             msClaimsStatusCatCode = MMSetTextFromNode(oNode)
                             oNode = lineItemInfo.SelectSingleNode(".//CLAIM_STATUS_CD")
@@ -1607,7 +1607,7 @@ L1:
             ViewOnly = mbViewOnly
         End Get
         Set(ByVal Value As Boolean)
-            mbViewOnly = False
+            mbViewOnly = Value
         End Set
     End Property
 
