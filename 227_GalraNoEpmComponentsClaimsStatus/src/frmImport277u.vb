@@ -71,6 +71,7 @@ Partial Public Class frmImport277u
     Private mbBillingProviderLevel As Boolean = False
 
     Private msRPCSTempTable As String = String.Empty
+    Private msImportFileName As String = String.Empty
     Private mbViewOnly As Boolean
     Private msCS As MITAREXClaimStatus
 
@@ -80,6 +81,8 @@ Partial Public Class frmImport277u
     ''' </summary>
     Private mcTrans As MITAREXTransType
     Private moTrans() As Object
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     ''' <summary>
     ''' mcMisc and mcODBC must be set here because Load already uses mcMisc.
@@ -111,7 +114,9 @@ Partial Public Class frmImport277u
         MITAREXImages.SetupCommandButton(Me.cmdBrowse, "DrillSmall")
 
         MITAREXImages.SetupImage(Me.imgImage, "Send")
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgImage.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgImage.Image, System.Drawing.Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
     End Sub
 
@@ -234,6 +239,7 @@ Partial Public Class frmImport277u
         CreateTempTable()
 
         sFile = Trim(sFileName)
+        msImportFileName = sFile
         If Not msCS Is Nothing Then
             ' msCS is Nothing when ProcessFile is called without Go; every use of msCS is guarded
             ' for that.
@@ -423,8 +429,8 @@ EventExit:
         Exit Sub
 
 ErrorHandler:
-        If lRet <> -1 Then
-            If Not mcMisc.SilentMode Then mcMisc.ShowMessageBox("File is not supported 277u file, please verify file format.", MsgBoxStyle.Exclamation, "")
+        If lRet <> -1 AndAlso Not mcMisc.SilentMode Then
+            mcMisc.ShowMessageBox("File is not supported 277u file, please verify file format.", MsgBoxStyle.Exclamation, "")
         Else
             mcMisc.MMErrorMsg(Err, TypeName(Me), "cmdOK_Click")
         End If
@@ -727,7 +733,7 @@ ErrorHandler:
             msClaimPayment = MMSetTextFromNode(xmlNode)
 
             'base payment_date field
-            xmlNode = xmlHCCSN.SelectSingleNode(".//CLAIM_STATUS_CATEGORY_CODE")
+            xmlNode = xmlHCCSN.SelectSingleNode(".//PAYMENT_DATE")
             msPaymentDate = MMSetTextFromNode(xmlNode)
 
             'base payment_method field
@@ -759,6 +765,8 @@ ErrorHandler:
             msTextMessage = MMSetTextFromNode(xmlNode)
 
             '*** Material added to handle insert into claim status ***
+            sPracticeID = String.Empty
+            sEncNbr = String.Empty
             If msPatientAccountNbr <> vbNullString Then
                 If Not GetPatControlNbrInfo(msPatientAccountNbr, sPracticeID, sEncNbr) Then
                     sPracticeID = Mid(msPatientAccountNbr, 1, 4)
@@ -851,7 +859,7 @@ ErrorHandler:
                     .Vars(13) = msCheckIssueDate
                     .Vars(14) = msCheckNbr
                     .Vars(15) = msBillingType
-                    .Vars(16) = msMemberIDNbr
+                    .Vars(16) = msMedRecIDNbr
                     .Vars(17) = sClaimID
                     .VarFormat(17) = Odbc.TransTypeFormat.mmFormatText
                     .Vars(18) = msTextMessage
@@ -1050,9 +1058,8 @@ ErrorHandler:
                             .Vars(17) = msSSN
                             .Vars(18) = msPatient
                             .Vars(19) = msPatientRelationship
-                            ' The file name comes from the text box, not from the name ProcessFile
-                            ' received.
-                            .Vars(20) = Me.txtFileName.Text
+                            ' The file name is the one ProcessFile received.
+                            .Vars(20) = msImportFileName
                             .Vars(21) = msRefTransTraceNbr
                             .Vars(22) = sPracticeName
                             .Vars(23) = sEncNbr
@@ -1272,7 +1279,7 @@ ErrorHandler:
                             .Vars(17) = msSSN
                             .Vars(18) = msPatient
                             .Vars(19) = msPatientRelationship
-                            .Vars(20) = Me.txtFileName.Text
+                            .Vars(20) = msImportFileName
                             .Vars(21) = msRefTransTraceNbr
                             .Vars(22) = sPracticeName
                             .Vars(23) = sEncNbr
@@ -2285,7 +2292,7 @@ ErrorHandler:
         End Get
         Set(ByVal Value As Boolean)
 
-            mbViewOnly = False
+            mbViewOnly = Value
 
         End Set
     End Property
