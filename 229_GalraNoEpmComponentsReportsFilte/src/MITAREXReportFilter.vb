@@ -34,8 +34,14 @@ Public Class MITAREXReportFilter
 
 	Public Sub InitCom(ByVal oMisc As GalraNo.Epm.Components.Misc.MITAREXMisc, ByVal oODBC As GalraNo.Epm.Components.Odbc.NGEPMCDB, ByVal oODBCRS As GalraNo.Epm.Components.Odbc.NGEPMCDB, ByVal oPlaybook As GalraNo.Epm.Components.Playbook.MITAREXPlayBook, ByVal oEventSettings As GalraNo.Epm.Components.EventSettings.MITAREXEventSettings, ByVal oSecurity As GalraNo.Epm.Components.Security.MITAREXSecurity)
 		mcReportFunctions = New GalraNo.Epm.Components.Reports.Functions.MITAREXReportFunctions
-		' The form is built from the fields this object already holds, not from the parameters.
-		' Set those fields through the MM properties before calling this.
+		' The parameters are stored in this object's fields. A parameter passed as Nothing keeps
+		' the value already set through the MM properties.
+		mcMisc = If(oMisc, mcMisc)
+		mcODBC = If(oODBC, mcODBC)
+		mcODBCRS = If(oODBCRS, mcODBCRS)
+		mcPlaybook = If(oPlaybook, mcPlaybook)
+		mcEventSettings = If(oEventSettings, mcEventSettings)
+		mcSecurity = If(oSecurity, mcSecurity)
 		mfrmReportFilter = New frmReportFilter(mcMisc, mcODBC, mcODBCRS, mcPlaybook, mcEventSettings, mcSecurity)
 	End Sub
 
@@ -238,6 +244,7 @@ Public Class MITAREXReportFilter
 			'Enable the report filter stack by registering the object
 			mcPlaybook.MMRegObject(Me)
 
+			Try
 			With mfrmReportFilter
 				' The local flags are copied to the form only here. Changing them after Go has no
 				' effect on the form until Go runs again.
@@ -261,8 +268,9 @@ Public Class MITAREXReportFilter
 				msReportFiltersUsed = .ReportFilters
 				gcRunFromReportServer = .RunFromReportServer
 			End With
-
+			Finally
 			mcPlaybook.MMUnRegObject(Me)
+			End Try
 
 		Catch ex As Exception
 			mcMisc.MMErrorMsg(ex, "")
