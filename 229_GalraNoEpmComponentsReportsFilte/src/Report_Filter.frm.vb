@@ -988,7 +988,7 @@ Partial Friend Class frmReportFilter
             Case 2542
                 sColDesc = "Vision Condition Indicator Code 2"
             Case 2543
-                sColDesc = "Vision Code Category 2"
+                sColDesc = "Vision Condition Indicator Code 3"
             Case 2544
                 sColDesc = "NonPar Provider Authorized to Send Electronic Claim"
             Case 2545
@@ -2305,7 +2305,7 @@ Partial Friend Class frmReportFilter
                 Case "Pat Rsp Dt"
                     sColDesc = "Patient Responsibility Date"
                 Case "Fnl Bill Dt"
-                    sColDesc = "First Bill Date"
+                    sColDesc = "Final Bill Date"
                 Case "Lst Bill Dt"
                     sColDesc = "Last Bill Date"
                 Case "BG Dt"
@@ -2564,7 +2564,7 @@ Partial Friend Class frmReportFilter
                     sColDesc = "User Defined Pricing 1"
                 Case "User Defined Pricing 2"
                     sColDesc = "User Defined Pricing 2"
-                Case 2729
+                Case "2729"
                     sColDesc = "Rx Indicator"
                 Case "Rental Ind"
                     sColDesc = "Rental Indicator"
