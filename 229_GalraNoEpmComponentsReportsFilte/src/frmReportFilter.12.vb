@@ -153,6 +153,8 @@ Partial Friend Class frmReportFilter
                     ' otherwise insert filters into filter table.
                     If chkNotExist.Count() > liIndex - 1 Then
                         liNumVals = MMGetListCount(CShort(macTempTbls(liTemp).TempTblFilterIndex - 1))
+                    Else
+                        liNumVals = 0
                     End If
 
                     If liNumVals > 0 Then
@@ -369,6 +371,7 @@ Partial Friend Class frmReportFilter
                 End If
                 ' Appended once per type 12 entry, after any replacement above.
                 msReportFilters = msReportFilters & lsLocationFilters
+                lsLocationFilters = vbNullString
 
             End If
         Next liTemp
