@@ -441,8 +441,8 @@ Partial Friend Class frmReportFilter
                 sTSSql = sTSSql & "(" & sValues & ")"
                 ptracking(lRow + 1).Sql = sTSSql
             Next lRow
-            ' If the role has no users, nothing runs, so the temp table keeps its previous rows.
-            If lRowCnt > 0 Then
+            ' If the role has no users, only the delete runs, so the temp table ends up empty.
+            If lRowCnt >= 0 Then
                 lReturn = mcMisc.Process(mcODBC.DBExecManyTS(ptracking, False, False))
                 ' The same delete and inserts are replayed on the reporting server, so the temp
                 ' tables on both servers match.
