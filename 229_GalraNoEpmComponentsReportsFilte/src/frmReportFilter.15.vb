@@ -357,15 +357,14 @@ Partial Friend Class frmReportFilter
 
         Next iWizTabLoop
 ' Layout pass, reached after the loop or on an out-of-range tab number. The bands of iTabCount
-' differ only in which entry types they resize and in error handling. A count of 0 or above 30
-' resizes nothing.
+' differ only in error handling. A count of 0 or above 30 resizes nothing.
 TheExit:
         Select Case iTabCount
             Case 1, 2, 3
                 For iTableCount = 1 To UBound(macTempTbls)
 
-                    ' Types 29, 101 and 102 are skipped only in this band. The higher bands
-                    ' skip only 101.
+                    ' Types 29, 101 and 102 are skipped in every band, as they have no set-up
+                    ' controls to resize.
                     If macTempTbls(iTableCount).TempTblFilter = True And macTempTbls(iTableCount).TempTblType <> 29 And macTempTbls(iTableCount).TempTblType <> 101 And macTempTbls(iTableCount).TempTblType <> 102 Then
 
                         iTabIndex = macTempTbls(iTableCount).TempTblFilterIndex
@@ -392,7 +391,7 @@ TheExit:
             Case 4, 5, 6, 7
                 For iTableCount = 1 To UBound(macTempTbls)
 
-                    If macTempTbls(iTableCount).TempTblFilter = True And macTempTbls(iTableCount).TempTblType <> 101 Then
+                    If macTempTbls(iTableCount).TempTblFilter = True And macTempTbls(iTableCount).TempTblType <> 29 And macTempTbls(iTableCount).TempTblType <> 101 And macTempTbls(iTableCount).TempTblType <> 102 Then
 
                         iTabIndex = macTempTbls(iTableCount).TempTblFilterIndex
                         ' No Resume Next here, so an error while resizing goes to ErrorHandler
@@ -408,7 +407,7 @@ TheExit:
 
                 For iTableCount = 1 To UBound(macTempTbls)
 
-                    If macTempTbls(iTableCount).TempTblFilter = True And macTempTbls(iTableCount).TempTblType <> 101 Then
+                    If macTempTbls(iTableCount).TempTblFilter = True And macTempTbls(iTableCount).TempTblType <> 29 And macTempTbls(iTableCount).TempTblType <> 101 And macTempTbls(iTableCount).TempTblType <> 102 Then
 
                         iTabIndex = macTempTbls(iTableCount).TempTblFilterIndex
                         lstTempTable(iTabIndex - 1).Width = CInt(VB6.TwipsToPixelsX(6645))
@@ -422,7 +421,7 @@ TheExit:
 
                 For iTableCount = 1 To UBound(macTempTbls)
 
-                    If macTempTbls(iTableCount).TempTblFilter = True And macTempTbls(iTableCount).TempTblType <> 101 Then
+                    If macTempTbls(iTableCount).TempTblFilter = True And macTempTbls(iTableCount).TempTblType <> 29 And macTempTbls(iTableCount).TempTblType <> 101 And macTempTbls(iTableCount).TempTblType <> 102 Then
 
                         iTabIndex = macTempTbls(iTableCount).TempTblFilterIndex
                         lstTempTable(iTabIndex - 1).Width = CInt(VB6.TwipsToPixelsX(6645))
