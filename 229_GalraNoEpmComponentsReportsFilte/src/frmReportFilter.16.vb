@@ -222,7 +222,7 @@ Partial Friend Class frmReportFilter
 						Exit Sub
 					End If
 				Next iTempIndex
-				macFilterFields(iIndex).IncludeFilter = IIf((txtNumber.Item(0).Text <> 0) Or (txtNumber.Item(1).Text <> 0), True, False)
+				macFilterFields(iIndex).IncludeFilter = IIf((Trim(txtNumber.Item(0).Text) <> "0") Or (Trim(txtNumber.Item(1).Text) <> "0"), True, False)
 				
 			Case FilterDataTypes.mmeTime
 				For iTempIndex = 0 To miFields - 1 Step 1
