@@ -77,23 +77,22 @@ Partial Friend Class frmReportFilter
             Case 36 ' Encounters
                 For iCtr = 0 To miFields - 1
                     If lblFilterField(iCtr).Text = macFilterFields(iIndex).CaptionInfo Then 'Make sure filter field is found
-                        ' Assigns whether the stored IncludeFilter equals "days entered", so it is
-                        ' True when both are set or both are unset. Here the text must also be
+                        ' Included only when encounter days were entered. Here the text must also be
                         ' numeric; the fallback below checks only for non-blank.
-                        bIncludeFilter = macFilterFields(iIndex).IncludeFilter = IIf(Trim$(txtEncounterDays.Text) <> vbNullString And IsNumeric(Trim$(txtEncounterDays.Text)), True, False)
+                        bIncludeFilter = IIf(Trim$(txtEncounterDays.Text) <> vbNullString And IsNumeric(Trim$(txtEncounterDays.Text)), True, False)
                         Exit Select
                     End If
                 Next iCtr
-                bIncludeFilter = macFilterFields(iIndex).IncludeFilter = IIf(Trim$(txtEncounterDays.Text) <> vbNullString, True, False)
+                bIncludeFilter = IIf(Trim$(txtEncounterDays.Text) <> vbNullString, True, False)
             Case 38 'HUC / Upin's case
                 For iCtr = 0 To miFields - 1
                     If lblFilterField(iCtr).Text = macFilterFields(iIndex).CaptionInfo Then 'Make sure filter field is found
                         ' Included when either number is non-zero.
-                        bIncludeFilter = IIf(txtNumber(0).Text <> 0 Or txtNumber(1).Text <> 0, True, False)
+                        bIncludeFilter = IIf(Trim$(txtNumber(0).Text) <> "0" Or Trim$(txtNumber(1).Text) <> "0", True, False)
                         Exit Select
                     End If
                 Next iCtr
-                bIncludeFilter = IIf(txtNumber(0).Text <> 0 Or txtNumber(1).Text <> 0, True, False)
+                bIncludeFilter = IIf(Trim$(txtNumber(0).Text) <> "0" Or Trim$(txtNumber(1).Text) <> "0", True, False)
         End Select
         Return bIncludeFilter
     End Function
