@@ -249,8 +249,13 @@ Partial Friend Class frmReportFilter
                         End If
                     End If
                 Next CheckCount
-                ' Unlike the labelled path, this value is stored without checking for "0".
-                macFilterFields(iField).DefaultData = MMGetFilterSingleDateData(iField - 1, iField)  'Case of special field - like in the Accession report - Year and Month of TRG_DOS or entrydate
+                ' As in the date-range case, a "0" result here returns False without showing a message.
+                sReturn = MMGetFilterSingleDateData(iField - 1, iField)  'Case of special field - like in the Accession report - Year and Month of TRG_DOS or entrydate
+                If sReturn = "0" Then
+                    MMUpdateFilterFieldData = False
+                    Exit Function
+                End If
+                macFilterFields(iField).DefaultData = sReturn
                 MMBuildFiltersUsedString(9, iField)
             Case 10 'Bad Debt Amount
                 For CheckCount = 0 To miFields - 1
@@ -587,8 +592,12 @@ Partial Friend Class frmReportFilter
                         Exit Function
                     End If
                 Next CheckCount
-                macFilterFields(iField).DefaultData = CStr(mcMisc.MMGetCurrentComboValue(cboContract, 1, cboContract.ListIndex))
-                MMBuildFiltersUsedString(42, iField)
+                If chkPatientInsurance.CheckState = System.Windows.Forms.CheckState.Checked Then
+                    macFilterFields(iField).DefaultData = "Y"
+                Else
+                    macFilterFields(iField).DefaultData = "N"
+                End If
+                MMBuildFiltersUsedString(43, iField)
 		End Select
 		
 	End Function
