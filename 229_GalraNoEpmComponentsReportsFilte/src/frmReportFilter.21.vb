@@ -225,13 +225,13 @@ Partial Friend Class frmReportFilter
 
                     If InStr(1, msReportFilters, macFilterFields(iField).CaptionInfo) = 0 Then
 
-                        ' A blank begin name is shown as "A", and that branch already ends
-                        ' with a comma. If both names are blank, the text becomes "(Caption):
-                        ' A, , ". A begin name with no end name becomes "(Caption): Smith, ".
+                        ' A blank begin name is shown as "A". If both names are blank, the
+                        ' text becomes "(Caption): A, ". A begin name with no end name
+                        ' becomes "(Caption): Smith, ".
                         If txtNameRange(0).Text <> vbNullString Then
                             msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): " & txtNameRange(0).Text
                         Else
-                            msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): A" & ", "
+                            msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): A"
                         End If
 
                         If txtNameRange(1).Text <> vbNullString Then
@@ -493,7 +493,7 @@ Partial Friend Class frmReportFilter
                         If chkERType(2).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Referral History, "
                         End If
-                        If chkERType(2).CheckState <> CheckState.Unchecked Then
+                        If chkERType(3).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Claim Status, "
                         End If
 
