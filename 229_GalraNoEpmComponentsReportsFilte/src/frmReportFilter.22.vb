@@ -264,9 +264,9 @@ Partial Friend Class frmReportFilter
 		sReturn = " -999 and " & mcReportFunctions.mmReportMaxAge & " "
 		
 		' A blank or zero minimum becomes -999 so that ages of 0 fall inside the range. The
-		' maximum spinner text is used as typed: minimum blank and maximum 90 give " -999 and 90
-		' ".
-		sReturn = " " & VB.IIf(Val(spnAge(0).CtlText) = 0, "-999", spnAge(0).CtlText) & " and " & spnAge(1).CtlText & " "
+		' maximum spinner text is used as typed unless blank, which gives the largest age value:
+		' minimum blank and maximum 90 give " -999 and 90 ".
+		sReturn = " " & VB.IIf(Val(spnAge(0).CtlText) = 0, "-999", spnAge(0).CtlText) & " and " & VB.IIf(VB.Trim(spnAge(1).CtlText) = "", mcReportFunctions.mmReportMaxAge, spnAge(1).CtlText) & " "
 		
 		'Return the filter data information for age between "x and y"
 		MMGetChargeAgeFilterData = sReturn
@@ -552,7 +552,7 @@ Partial Friend Class frmReportFilter
 		
 		sFilterData = sFilterData & ")"
 		
-		If sFilterData = "('')" Then
+		If sFilterData = "()" Then
 		Else
 			MMGetTransStatusFilterData = sFilterData
 		End If
