@@ -350,6 +350,7 @@ Partial Friend Class frmReportFilter
                 If iTypeIndex > 0 Then
                     txtCustomBool.Load(iTypeIndex)
                 End If
+                txtCustomBool(iTypeIndex).Visible = True
                 txtCustomBool(iTypeIndex).Left = cCustomFilterLeft
                 txtCustomBool(iTypeIndex).Width = cCustomFilterWidth / 15
                 txtCustomBool(iTypeIndex).Top = sngTopNew
