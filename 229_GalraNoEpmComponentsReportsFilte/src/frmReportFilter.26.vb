@@ -162,7 +162,7 @@ Partial Friend Class frmReportFilter
                     ' Only these types get a caption label here. Types 1, 18, 9, 12, 16 and 44
                     ' advance miFields in their own cases below, and types 8 and 21 take no row.
                     Case 2, 3, 4, 5, 6, 10, 11, 13, 14, 17, 19, 20, 22, 23, 24, 25, 26, 28, 29, 30, 31, 32, 33, 34, 35, 36, 37, 38, 39, 40, 41, 42, 43, 45, 46, _
-                        47, 49, 50, 51
+                        47, 49, 50, 51, 27, 52, 53
                         miFields = miFields + 1
                         ' i ends as the index of this field's label. Every case below positions
                         ' its control relative to lblFilterField(i).
@@ -821,7 +821,7 @@ Partial Friend Class frmReportFilter
                         Else
                             chkPrimaryNo.CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
-                        lblFilterField(0).Text = "Primary Employer Ind"
+                        lblFilterField(i).Text = "Primary Employer Ind"
 
                     Case 32
                         MMLoadClaimStatusCatDescCombo()
@@ -912,9 +912,8 @@ Partial Friend Class frmReportFilter
                         mcMisc.ComboFindString(cboApptStatus, sFillField, 1)
                         SelectStatusComboItems(sFillField)
 
-                        ' Equals is called on the string itself, so a Nothing default throws here.
-                        ' Control then jumps to ErrorHandler and every later field is skipped.
-                        If sFillField.Equals("none") Then
+                        ' A default of "none" selects Rejected. A Nothing default compares as empty.
+                        If sFillField = "none" Then
                             cboApptStatus.ListIndex = 2
                             cboApptStatus.CtlText = "Rejected"
                         End If
