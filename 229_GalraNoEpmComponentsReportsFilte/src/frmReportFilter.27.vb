@@ -75,8 +75,9 @@ Partial Friend Class frmReportFilter
         End With
     End Sub
     Private Sub MMLoadApptTimeCombos()
-        ' A value CShort cannot convert raises here, because this Sub has no error handler.
-        Dim iIncrement As Short = CShort(mcODBC.GetPracticePref(PreferenceKeyID.PREF_RPT_TIME, False))
+        ' An empty or non-numeric value reads as 0. A number outside the Short range raises here,
+        ' because this Sub has no error handler.
+        Dim iIncrement As Short = CShort(Val(mcODBC.GetPracticePref(PreferenceKeyID.PREF_RPT_TIME, False)))
         'If time increment pref is not set then default to 15 minutes
         If iIncrement <= 0 Then
             mcMisc.CreateTimeCombo(cboToTime, 15)
