@@ -203,7 +203,7 @@ Partial Friend Class frmReportFilter
                     Case 12
                         If mbLocations Then
                             If MMShowRptLocations() _
-                             Or mcMisc.User = "ADMIN" Then
+                             Or UCase(mcMainAppSecurity.LoginID) = "ADMIN" Then
                                 mbShowFilter = True
                                 mbLocations = True
                             Else
@@ -221,7 +221,7 @@ Partial Friend Class frmReportFilter
                     Case 41
                         If mbLocations Then
                             If MMShowRptLocationSubgrouping(1) _
-                             Or mcMisc.User = "ADMIN" Then
+                             Or UCase(mcMainAppSecurity.LoginID) = "ADMIN" Then
                                 mbShowFilter = True
                             Else
                                 mbShowFilter = False
@@ -232,7 +232,7 @@ Partial Friend Class frmReportFilter
                     Case 42
                         If mbLocations Then
                             If MMShowRptLocationSubgrouping(2) _
-                             Or mcMisc.User = "ADMIN" Then
+                             Or UCase(mcMainAppSecurity.LoginID) = "ADMIN" Then
                                 mbShowFilter = True
                             Else
                                 mbShowFilter = False
@@ -521,7 +521,7 @@ PROC_ERR:
                 mcReportProperties.ReportType, Nothing, "")
             Else 'Otherwise, use the existing practice id.
                 'NOTE: if you want to do the insert in ODBC, then look at mcReportMisc InsertIntoTempTable
-                tsPractice = Nothing
+                ReDim tsPractice(1)
                 InitArray(tsPractice)
                 tsPractice(1).Sql = "Insert " & macTempTbls(iTbl).TempTblName & " values ('" & mcMisc.PracticeID & "')"
 
