@@ -187,11 +187,9 @@ Partial Friend Class frmReportFilter
                 oSearchAddRemove.Mode = AddRemoveSearchMode.Guarantor_SubType
             Case 23, 95
                 oSearchAddRemove.Mode = AddRemoveSearchMode.Guarantor_Type
-            Case 24
-            Case 48
+            Case 24, 48
                 oSearchAddRemove.Mode = AddRemoveSearchMode.Payors
-            Case 25
-            Case 26, 39, 68, 69, 70, 71
+            Case 25, 26, 39, 68, 69, 70, 71
                 oSearchAddRemove.Mode = AddRemoveSearchMode.Payor_Contract
             Case 37
                 oSearchAddRemove.Mode = AddRemoveSearchMode.ProviderType
