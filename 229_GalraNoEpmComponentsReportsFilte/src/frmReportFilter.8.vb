@@ -264,7 +264,7 @@ Partial Friend Class frmReportFilter
                     iCounter = iCounter + 1
                 End If
             Next iSort
-            If iCounter >= 12 Then
+            If iCounter > 12 Then
                 ' Only the cell just changed at (iRow, iCol) is cleared. Earlier sorts are kept.
                 .CellPicture(iRow, iCol) = Nothing
                 mcMisc.ShowMessageBox(mmMsgNoSort, MsgBoxStyle.Information, "")
@@ -388,13 +388,13 @@ Partial Friend Class frmReportFilter
                         Case 1
                             ' This runs after the group-by marking. When a format override is
                             ' present, cells 2, 3 and 5 with no check are set back to empty text,
-                            ' so a group-by column reopens there.
+                            ' except on a group-by column, which stays blocked.
                             If macColumns(iCol).ColumnFormat = vbNullString Then
                                 'disable the totals selections if the column has a NO format override...
                                 If TypeOf .CellPicture(iRow, 2) Is GalraNo.Epm.Components.ListBox.MITAREXListBox.MITAREXNullImage Then .CellText(iRow, 2) = mmNoTotal
                                 If TypeOf .CellPicture(iRow, 3) Is GalraNo.Epm.Components.ListBox.MITAREXListBox.MITAREXNullImage Then .CellText(iRow, 3) = mmNoTotal
                                 If TypeOf .CellPicture(iRow, 5) Is GalraNo.Epm.Components.ListBox.MITAREXListBox.MITAREXNullImage Then .CellText(iRow, 5) = mmNoTotal
-                            Else
+                            ElseIf Not macColumns(iCol).ColumnGroupBy Then
                                 'Check to see if the columns should be totaled if there is a special format
                                 '1. If the only totaled column is the 1st one 
                                 '2. the only totaled column is the last one
@@ -414,7 +414,7 @@ Partial Friend Class frmReportFilter
                     End Select
                 End If
 
-                If (InStr(sRptOrigName, "Statistical Analysis") > 0 AndAlso
+                If (macColumns(iCol).ColumnWidth >= 0 AndAlso InStr(sRptOrigName, "Statistical Analysis") > 0 AndAlso
                 ((macColumns(iCol).ColumnName = "Nbr Kept") Or (macColumns(iCol).ColumnName = "Nbr Canc") Or
                 (macColumns(iCol).ColumnName = "Nbr NS") Or (macColumns(iCol).ColumnName = "Nbr Exp") Or
                 (macColumns(iCol).ColumnName = "Nbr Pnd") Or (macColumns(iCol).ColumnName = "Nbr Sched"))) Then
@@ -422,7 +422,7 @@ Partial Friend Class frmReportFilter
                     .CellText(iRow, 5) = mmNoTotal
                 End If
 
-                If (InStr(sRptOrigName, "Insurance Aging Analysis - Age Responsible Balances Only") > 0 AndAlso
+                If (macColumns(iCol).ColumnWidth >= 0 AndAlso InStr(sRptOrigName, "Insurance Aging Analysis - Age Responsible Balances Only") > 0 AndAlso
                               ((macColumns(iCol).ColumnName = "Enc Bal") Or (macColumns(iCol).ColumnName = "Ln Itm Amt") Or
                               (macColumns(iCol).ColumnName = "Chg Amt"))) Then
                     .CellText(iRow, 2) = mmNoTotal
