@@ -546,7 +546,10 @@ ExitSub:
                 ' The order matters: filter tables, then filter choices, then report
                 ' properties, then column order.
                 MMUpdateFilterTables() 'Generate SQL command
-                MMProcessFilterChoices() 'Process filter choices, spawns own cursor
+                If MMProcessFilterChoices() = False Then 'Process filter choices, spawns own cursor
+                    If mcMisc.SilentMode = False Then Me.Visible = True
+                    Exit Sub
+                End If
                 MMUpdateReportProperties()
                 ProcessNewColumnOrder()
                 prefLocDisplayMsg = False
