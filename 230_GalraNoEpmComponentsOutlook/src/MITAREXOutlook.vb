@@ -38,8 +38,9 @@ Public Class MITAREXOutlook
     ''' after the user closes it.
     ''' </summary>
     Public Sub Go()
-        Dim cfrmOutlook As New frmOutlook(mcMisc, mcODBC)
-        cfrmOutlook.ShowDialog()
+        Using cfrmOutlook As New frmOutlook(mcMisc, mcODBC)
+            cfrmOutlook.ShowDialog()
+        End Using
     End Sub
 
     Public Sub DownLoad(ByVal sResource As String, ByVal iNumDays As Short, Optional ByVal bDeleteApptsInd As Boolean = True)
