@@ -10,6 +10,7 @@ Friend Class frmOutlook
 	Private mcTrans As GalraNo.Epm.Components.Odbc.MITAREXTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
 	Private mobjApp As Microsoft.Office.Interop.Outlook.Application
 	Private mobjMAPI As Microsoft.Office.Interop.Outlook.NameSpace
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 
 	''You can pass an outlook name space (project) to the form.
 	Public WriteOnly Property OutlookNameSpace() As Microsoft.Office.Interop.Outlook.NameSpace
@@ -123,7 +124,11 @@ ErrorHandler:
 		Dim imgTemp As PictureBox = imgFormImage
 		GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(imgTemp, "OUTLOOKDOWNLOAD")
 		imgFormImage = imgTemp
-		Me.Icon = System.Drawing.Icon.FromHandle(CType(imgFormImage.Image, System.Drawing.Bitmap).GetHicon)
+		Dim hIcon As IntPtr = CType(imgFormImage.Image, System.Drawing.Bitmap).GetHicon
+		Using oTempIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+			Me.Icon = CType(oTempIcon.Clone(), System.Drawing.Icon)
+		End Using
+		DestroyIcon(hIcon)
 		SetTabOrder()
 		' If this changes the state, CheckedChanged fires, which enables and checks
 		' chkDeleteHistory (the designer leaves it disabled).
