@@ -50,8 +50,14 @@ Partial Friend Class frmAMNotes
         cboUserNote.MaxDropDownLines = 20
 
         ' SetupImage must leave a Bitmap in imgChart.Image, or DirectCast throws.
-        Me.Icon = System.Drawing.Icon.FromHandle(DirectCast(imgChart.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = DirectCast(imgChart.Image, Bitmap).GetHicon
+        Using oTempIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = DirectCast(oTempIcon.Clone(), System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
     End Sub
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     Private Function checkIfAdminUser(ByVal userId As String) As Boolean
         Dim MsRS As MITAREXTransType = New MITAREXTransType
@@ -206,7 +212,7 @@ Partial Friend Class frmAMNotes
 
             End While
 
-            If iPageCount <> 0 OrElse (meMode = SystemFormsNoteMode.ngSysFormNewICSDocNote OrElse meMode = SystemFormsNoteMode.ngSysFormNewICSPageNote) OrElse (meMode = SystemFormsNoteMode.ngSysFormOpenICSDocNote OrElse meMode = SystemFormsNoteMode.ngSysFormOpenICSPageNote) Then oListOfPages.Add(sList + text)
+            If iPageCount <> 0 OrElse text.Length > 0 OrElse (meMode = SystemFormsNoteMode.ngSysFormNewICSDocNote OrElse meMode = SystemFormsNoteMode.ngSysFormNewICSPageNote) OrElse (meMode = SystemFormsNoteMode.ngSysFormOpenICSDocNote OrElse meMode = SystemFormsNoteMode.ngSysFormOpenICSPageNote) Then oListOfPages.Add(sList + text)
         End If
 
         Return oListOfPages
@@ -344,7 +350,7 @@ Partial Friend Class frmAMNotes
                 .MarginBottom = .PageHeight - .MarginTop
                 .MarginRight = .PageWidth - .MarginLeft
                 .Font = VB6.FontChangeBold(.Font, True)
-                .Font = VB6.FontChangeName(.Font, "MS Sans Sarif")
+                .Font = VB6.FontChangeName(.Font, "MS Sans Serif")
                 .Font = VB6.FontChangeSize(.Font, 13)
                 .CurrentX = 67
                 .Font = VB6.FontChangeSize(.Font, 10)
