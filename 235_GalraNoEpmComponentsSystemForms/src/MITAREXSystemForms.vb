@@ -329,9 +329,9 @@ Imports GalraNo.Epm.Components.EventSettings
 
     'Notify form that esc key is pressed and the form should be closed
     Public Sub OnEscClicked()
-        ' After Close the field still holds the closed form, so a later ModeFindReport Go does not
-        ' create a new one.
+        ' After Close the field is cleared, so a later ModeFindReport Go creates a new form.
         mfrmFindReport.Close()
+        mfrmFindReport = Nothing
     End Sub
 
     Public ReadOnly Property MatchCase() As Boolean
@@ -767,6 +767,7 @@ Imports GalraNo.Epm.Components.EventSettings
         ' dialog is chosen. This registration pairs with MMUnRegMe after the Select, so every
         ' branch runs between the two.
         mcPlaybook.MMRegObject(Me)
+        Try
 
         'PracticeForm_Load
         Select Case myForm
@@ -967,7 +968,9 @@ Imports GalraNo.Epm.Components.EventSettings
             Case Else
                 mcMisc.ShowMessageBox("This screen has received incorrect parameters!", VB.MsgBoxStyle.Exclamation, "")
         End Select
+        Finally
         mcPlaybook.MMUnRegMe()
+        End Try
 
     End Sub
 
