@@ -237,7 +237,7 @@ Partial Friend Class frmAMNotes
                                 .Text = .Text & ControlChars.CrLf & "After: N/A"
                             End If
                         Else
-                            .Text = mcMisc.StringParse((msSigEvent), "|", 3, 3)
+                            .Text = mcMisc.StringParse((msSigEvent), "|", 1, 1)
                         End If
                     Else
                         If msSigEventID <> vbNullString Then
@@ -513,12 +513,12 @@ Partial Friend Class frmAMNotes
                 End If
             End If
 
-            ' This runs after the earlier sealed-based delete setting for ICS notes and replaces
-            ' it, so for open ICS notes only the delete right decides.
+            ' This runs after the earlier sealed-based delete setting for ICS notes and keeps the
+            ' sealed check, so for open ICS notes both the seal and the delete right decide.
             If meMode = SystemFormsNoteMode.ngSysFormOpenICSDocNote _
         Or meMode = SystemFormsNoteMode.ngSysFormOpenICSPageNote Then
                 If bCanUserDeleteInfo = True Then
-                    cmdDelete.Enabled = True
+                    cmdDelete.Enabled = (mbICSNoteSealed = False)
                 Else
                     cmdDelete.Enabled = False
                 End If
