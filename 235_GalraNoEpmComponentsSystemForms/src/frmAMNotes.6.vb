@@ -289,9 +289,28 @@ NGEPMLModule_NGEPMModule_Err:
         With mclsTransType
             .Init()
             .Trans = "update"
-            .Table = "notes"
-            .Where = "where practice_id = '" & SqlText(mcMisc.PracticeID) & "' and note_id = '" & SqlText(sNoteID) & "' " & _
-                     "and person_id = '" & SqlText(msPersonID) & "'"
+            Select Case meMode
+                Case SystemFormsNoteMode.ngSysFormOpenAccountNote, SystemFormsNoteMode.ngSysFormNewAccountNote
+                    .Table = "account_notes"
+                    .Where = "where practice_id = '" & SqlText(mcMisc.PracticeID) & "' and note_id = '" & SqlText(sNoteID) & "' " & _
+                             "and source_id = '" & SqlText(msSourceID) & "'"
+                Case SystemFormsNoteMode.ngSysFormOpenEncounterNote, SystemFormsNoteMode.ngSysFormNewEncounterNote
+                    .Table = "encounter_notes"
+                    .Where = "where practice_id = '" & SqlText(mcMisc.PracticeID) & "' and enc_id = '" & SqlText(msEncounterID) & "' and " & _
+                              "create_timestamp = " & mcODBC.GetDBConvert("'" & SqlText(msCreateDate) & "'", "timestamp", "YYYY-MM-DD HH24:MI:SS FF3")
+                Case SystemFormsNoteMode.ngSysFormOpenICSDocNote, SystemFormsNoteMode.ngSysFormNewICSDocNote
+                    .Table = "notes"
+                    .Where = "where practice_id = '" & SqlText(mcMisc.PracticeID) & "' and note_id = '" & SqlText(sNoteID) & "' " & _
+                              "and document_id = '" & SqlText(msDocID) & "'"
+                Case SystemFormsNoteMode.ngSysFormOpenICSPageNote, SystemFormsNoteMode.ngSysFormNewICSPageNote
+                    .Table = "notes"
+                    .Where = "where practice_id = '" & SqlText(mcMisc.PracticeID) & "' and note_id = '" & SqlText(sNoteID) & "' " & _
+                              "and document_id = '" & SqlText(msDocID) & "' and page_id = '" & SqlText(msPageID) & "' "
+                Case Else
+                    .Table = "notes"
+                    .Where = "where practice_id = '" & SqlText(mcMisc.PracticeID) & "' and note_id = '" & SqlText(sNoteID) & "' " & _
+                             "and person_id = '" & SqlText(msPersonID) & "'"
+            End Select
             .VarColumns = "lockout_ind, lockout_user_id"
             .Vars(1) = "N"
             .Vars(2) = mcMisc.User
