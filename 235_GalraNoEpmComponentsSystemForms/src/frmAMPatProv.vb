@@ -43,6 +43,12 @@ Partial Friend Class frmAMPatProv
 	''' </summary>
 	Private msProvider As String = String.Empty
 	Private mbLoading As Boolean
+	''' <summary>
+	''' Set when the last INSERT or UPDATE in SQL ended in an error.
+	''' </summary>
+	Private mbSqlFailed As Boolean
+	
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 	
 	
 	
@@ -403,10 +409,15 @@ MMCheckOverlappingDates_Error:
             End If
         End If
 
+        mbSqlFailed = False
         If myMode = mmModeNew Then
             Call SQL("INSERT")
         Else
             Call SQL("UPDATE")
+        End If
+        If mbSqlFailed Then
+            Cursor.Current = System.Windows.Forms.Cursors.Default
+            Exit Sub
         End If
 
         'UPGRADE_WARNING: Couldn't resolve default property of object mcPlaybook.MMPostMessage(QBTest.Message). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -599,7 +610,9 @@ MMCheckOverlappingDates_Error:
 
         ' Requires SetupImage to have put a Bitmap in imgImage, since the window icon is built
         ' from it.
-        Me.Icon = Drawing.Icon.FromHandle(DirectCast(imgImage.Image, Drawing.Bitmap).GetHicon())
+        Dim hIcon As IntPtr = DirectCast(imgImage.Image, Drawing.Bitmap).GetHicon()
+        Me.Icon = DirectCast(Drawing.Icon.FromHandle(hIcon).Clone(), Drawing.Icon)
+        DestroyIcon(hIcon)
 
         Call InitSearch()
 		' LOAD fills the preference list before SELECT picks the stored preference from it.
@@ -741,10 +754,17 @@ MMCheckOverlappingDates_Error:
 
         mcProviderSearch.TextBoxLostFocus()
 
-        ' With no list row selected or blank text, no provider ID is kept, so ValidateData later
-        ' blanks the field and the save is refused.
-        If lstSearch.ListIndex = -1 Or Trim(txtProvider.Text) = vbNullString Then
+        ' With blank text, or no list row selected and text that no longer matches the kept
+        ' provider, no provider ID is kept, so ValidateData later blanks the field and the save is
+        ' refused.
+        If Trim(txtProvider.Text) = vbNullString Then
             msProvider = Nothing
+            Exit Sub
+        End If
+        If lstSearch.ListIndex = -1 Then
+            If String.IsNullOrEmpty(msProvider) OrElse Trim(txtProvider.Text) <> Trim(mcODBC.DBGetCodeFileDesc("mf_provider_mstr,description,provider_id", msProvider, 0)) Then
+                msProvider = Nothing
+            End If
             Exit Sub
         End If
 
@@ -893,6 +913,7 @@ MMCheckOverlappingDates_Error:
         Erase lArrayVars
 		Exit Sub
 SQL_Error: 
+		mbSqlFailed = True
 		Call mcMisc.MMErrorMsg(Err, TypeName(Me), "SQL")
 		Resume SQL_CleanExit
 SQL_CleanExit: 
