@@ -66,7 +66,7 @@ Friend Class frmAbout
         '------------------------------------------------------------
         ' Open RegKey Under KeyRoot {HKEY_LOCAL_MACHINE...}"
         '------------------------------------------------------------
-        rc = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_ALL_ACCESS, hKey) ' Open Registry Key
+        rc = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_QUERY_VALUE, hKey) ' Open Registry Key
 
         If rc <> ERROR_SUCCESS Then GoTo GetKeyError ' Handle Error...
 
@@ -425,6 +425,7 @@ SysInfoErr:
         objLogViewer.LogViewerControl1.Message = ""
         ' Modal, so control returns here only after the viewer is closed.
         objLogViewer.ShowDialog()
+        objLogViewer.Dispose()
         objLogViewer = Nothing
 
     End Sub
