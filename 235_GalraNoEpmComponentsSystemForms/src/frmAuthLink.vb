@@ -19,6 +19,8 @@ Friend Class frmAuthLink
     ''' separately to each action.
     ''' </summary>
     Private m_auth As ITwoFactorAuthenticator
+
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     '****************************************************************************************************
 
     Private mcTrans As GalraNo.Epm.Components.Odbc.MITAREXTransType = New GalraNo.Epm.Components.Odbc.MITAREXTransType
@@ -188,7 +190,9 @@ Friend Class frmAuthLink
         GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(imgPayer, "INTERFACES")
         ' The form icon is taken from the image loaded into imgPayer just above, so SetupImage
         ' must run first.
-        Icon = System.Drawing.Icon.FromHandle(CType(imgPayer.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgPayer.Image, Bitmap).GetHicon
+        Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
         ' This must run before the AuthenticationUser is built, because that uses lblUsername.Text
         ' filled here. It also sets mbEPCSServiceLevelEnabled, which is read below.
@@ -206,12 +210,14 @@ Friend Class frmAuthLink
         cmdAuthenticateRegistrarA.Enabled = mbEPCSServiceLevelEnabled
         cmdAuthenticateRegistrarB.Enabled = False
 
-        ' If this fails, the error is only shown. Loading continues with m_auth left unset.
+        ' If this fails, the error is shown and the credential actions are disabled. Loading
+        ' continues with m_auth left unset.
         Try
             m_user = New AuthenticationUser(lblUsername.Text, msUserID, msPracticeID, msEnterpriseID)
             m_auth = TwoFactorAuth_ServiceLocator.GetTwoFactorAuthenticator(m_user)
         Catch ex As Exception
             MessageBox.Show("Error trying to create two-factor authentication service: " + ex.Message)
+            cmdCredentialActionGo.Enabled = False
         End Try
 
         ' mbLoad is still True here, so setting the checkboxes does not fire the enable or disable
