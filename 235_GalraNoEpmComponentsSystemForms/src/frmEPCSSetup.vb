@@ -21,6 +21,8 @@ Partial Friend Class frmEPCSSetup
 	Private mbLoad As Boolean
 	Private mbRowInserted As Boolean
 
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 	Public WriteOnly Property PracticeMode() As Boolean
 		Set(ByVal Value As Boolean)
 			mbPracticeMode = Value
@@ -99,7 +101,9 @@ Partial Friend Class frmEPCSSetup
         Images.MITAREXImages.SetupImage(imgPayer, "INTERFACES")
         ' imgPayer is never added to any Controls collection; it only supplies the window icon and
         ' must hold a Bitmap.
-        Icon = Icon.FromHandle(CType(imgPayer.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgPayer.Image, Bitmap).GetHicon
+        Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+        DestroyIcon(hIcon)
 
         ' The path can only come from the Browse dialog.
         txtCertFilePath.ReadOnly = True
