@@ -41,6 +41,8 @@ Friend Class frmFamilyInfo
     Private miNumCols As Short
     Private mlNumRows As Integer
     Private mbDisableSlidingFee As Boolean
+    Private mbSqlFailed As Boolean
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     ' DIRTY READ - as stated above, if reading in a record into a form, the form gets marked dirty.
     ' if no changes are made, the form does not need to be saved and exited without prompting the user.
@@ -184,6 +186,7 @@ Friend Class frmFamilyInfo
         Else
             If NGDuplicateCheck() Then
                 'Call ODBC to either update or insert an entry
+                mbSqlFailed = False
                 If myMode = mmModeOpen Then
                     Call SQL("UPDATE")
                 Else
@@ -194,6 +197,9 @@ Friend Class frmFamilyInfo
                 Exit Sub
             End If
 
+            If mbSqlFailed Then
+                Exit Sub
+            End If
             ' 3011 tells the caller the record was saved, the code callers test for; 3006 means
             ' cancelled.
             miReturnCode = 3011
@@ -406,6 +412,7 @@ CLEANUP:
         Exit Sub
 
 ERROR_HANDLER:
+        mbSqlFailed = True
         mcMisc.MMErrorMsg(Err, TypeName(Me), "SQL")
         GoTo CLEANUP
 
@@ -469,7 +476,9 @@ ERROR_HANDLER:
         GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(Me.cmdDemote, "Down")
         GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(Me.cmdPromote, "Up")
         ' The window icon is built from the coach image, so SetupImage must run first.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgCoach.Image, System.Drawing.Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgCoach.Image, System.Drawing.Bitmap).GetHicon()
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
         Me.Text = "Family Info"
         Me.FormatForm()
         ' FormatForm loads the record and sets the spinner, which fires the change handlers. Dirty
@@ -954,7 +963,7 @@ ERROR_HANDLER:
                 bValidMove = .ListIndex > -1 And (.ListIndex + 1) <> .ListCount
                 sText = "The selected item cannot be demoted further."
             Else
-                bValidMove = .ListCount > 0 And .ListIndex <> 0
+                bValidMove = .ListCount > 0 And .ListIndex > 0
                 sText = "The selected item cannot be promoted further."
             End If
 
@@ -1028,8 +1037,13 @@ PopError:
                 sPersonSlidingFeeSchedID = mcODBC.DBFormat(.TextMatrix(i, 6, Nothing), TransTypeFormat.mmFormatText, False)
                 ReDim Preserve uSql(i + 1)
                 uSql(i + 1) = New MITAREXTransTSType
-                sSql = "UPDATE practice_person_sliding_fee SET seq_nbr = " & Trim(CStr(i)) & " "
-                sSql = sSql & "WHERE person_sliding_fee_sched_id = '" & SqlText(sPersonSlidingFeeSchedID) & "' "
+                If Len(Trim(msEncID)) = 0 Then
+                    sSql = "UPDATE practice_person_sliding_fee SET seq_nbr = " & Trim(CStr(i)) & " "
+                    sSql = sSql & "WHERE person_sliding_fee_sched_id = '" & SqlText(sPersonSlidingFeeSchedID) & "' "
+                Else
+                    sSql = "UPDATE enc_sliding_fee_schedules SET seq_nbr = " & Trim(CStr(i)) & " "
+                    sSql = sSql & "WHERE enc_sliding_fee_schedules_id = '" & SqlText(sPersonSlidingFeeSchedID) & "' "
+                End If
                 uSql(i + 1).Sql = sSql
             Next
         End With
