@@ -164,10 +164,11 @@ Friend Class frmFindReport
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         Try
             OnCancelButtonClicked(New ButtonClickedEventArgs(True))
-            Me.Close()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "GalraNo", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            Me.Close()
         End Try
     End Sub
 
