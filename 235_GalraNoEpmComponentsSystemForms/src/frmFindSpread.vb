@@ -39,6 +39,7 @@ Friend Class frmFindSpread
         ' Clearing the text first means the load step starts with Find Next disabled, so the
         ' dialog cannot be accepted until something is typed.
         msFindString = String.Empty
+        mbIsCanceled = True
         ShowDialog()
     End Sub
 
@@ -68,6 +69,7 @@ Friend Class frmFindSpread
     Private Sub cmdFind_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdFind.Click
         ' Both assignments trim, so the caller never gets leading or trailing spaces.
         msFindString = Trim(txtFind.Text)
+        mbIsCanceled = False
         Close()
     End Sub
 
