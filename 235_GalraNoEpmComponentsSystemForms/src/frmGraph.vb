@@ -26,6 +26,10 @@ Friend Class frmGraph
     Private msPtName As String = String.Empty
     Private moChartConfiguration As GalraNo.Shared.Dashboard.Widgets.NGChartConfiguration
     Private mnuPopup As New MITAREXPopupMenuList
+
+    <System.Runtime.InteropServices.DllImport("user32.dll")>
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
     '
     Public Sub New(ByVal oMisc As MITAREXMisc, ByVal oODBC As NGEPMCDB, ByVal oPlaybook As MITAREXPlayBook)
         MyBase.New()
@@ -207,7 +211,7 @@ Friend Class frmGraph
                             ' The decimal text is converted by the DataTable into the Double
                             ' column.
                             row("Value1") = CStr(CDec(Trim(masSQLData(3, x))))
-                            row("Value2") = CStr(CDec(Trim(masSQLData(4, x))))
+                            If Trim(masSQLData(4, x)) <> vbNullString Then row("Value2") = CStr(CDec(Trim(masSQLData(4, x))))
                             tb.Rows.Add(row)
                         Else
                             'add datarow to datatable 
@@ -274,7 +278,9 @@ Friend Class frmGraph
         MITAREXImages.SetupImage(imgTemp, "LISTDAYTIMER")
         ' The icon is built from imgForm's image, so SetupImage must have left a Bitmap in it
         ' before this line runs.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgForm.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgForm.Image, Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
         pnlHelpNote(0).BackColor = System.Drawing.ColorTranslator.FromOle(lImageColor)
         '
@@ -492,9 +498,9 @@ Friend Class frmGraph
             sFile = .FileName
             If .Cancelled = True Then Exit Sub
         End With
-        ' The extension is added only when the name has no dot anywhere. For example,
-        ' "C:\v1.2\chart" is saved without ".jpeg" because the dot is in the folder name.
-        If InStr(1, sFile, ".") = 0 Then sFile = sFile & ".jpeg"
+        ' The extension is added only when the file name itself has none. For example,
+        ' "C:\v1.2\chart" is saved as "C:\v1.2\chart.jpeg".
+        If System.IO.Path.GetExtension(sFile) = "" Then sFile = sFile & ".jpeg"
         chartClinicData.ChartSave(sFile)
     End Sub
 
