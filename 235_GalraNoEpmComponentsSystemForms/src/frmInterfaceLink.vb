@@ -27,6 +27,8 @@ Friend Class frmInterfaceLink
     Private msSourceColumn As String = String.Empty
     Private msCodeType As String = String.Empty
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Enum FormModes
         ngModeNew = 1
         ngModeOpen
@@ -373,7 +375,9 @@ Friend Class frmInterfaceLink
             MITAREXImages.SetupCommandButton(cmdNext, "")
             MITAREXImages.SetupCommandButton(cmdWhoWhen, "WHOWHEN")
             MITAREXImages.SetupImage(imgPayer, "INTERFACES")
-            Icon = System.Drawing.Icon.FromHandle(CType(imgPayer.Image, System.Drawing.Bitmap).GetHicon())
+            Dim hIcon As IntPtr = CType(imgPayer.Image, System.Drawing.Bitmap).GetHicon()
+            Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            DestroyIcon(hIcon)
             SQL("LOAD")
 
             If meMode = FormModes.ngModeOpen Then
@@ -1095,6 +1099,7 @@ bad:
         'Now save the updated user
         Try
             SavedProviders = client.SaveProvider(SSOUser)
+            Me.ssoUserID = String.Empty
             For Each item As Provider In SavedProviders
                 If item.GalraNoUserId = SSOUser.GalraNoUserId Then
                     Me.ssoUserID = item.SSOUserId.ToString
