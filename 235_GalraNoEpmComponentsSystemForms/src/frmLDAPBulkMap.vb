@@ -382,6 +382,7 @@ L1:
             Dim de As New System.DirectoryServices.DirectoryEntry()
             Dim ds As New System.DirectoryServices.DirectorySearcher(de)
             Dim sr As System.DirectoryServices.SearchResult
+            Dim srEntry As System.DirectoryServices.DirectoryEntry = Nothing
 
             ' Replaces the default root passed to the constructor, so searches run against
             ' Me.Domain.
@@ -396,10 +397,10 @@ L1:
             ds.SizeLimit = 25
             sSearchFilter = "(&(objectClass=user)"
             ' With an empty login the filter is just (objectClass=user), so FindOne returns an
-            ' arbitrary user. Otherwise the trailing "*" makes this a prefix match, and only the
-            ' first hit is kept.
+            ' arbitrary user. Otherwise only an account whose name equals the login
+            ' matches.
             If (sSearchPattern.Length > 0) Then
-                sSearchFilter = sSearchFilter + "(sAMAccountName=" & sSearchPattern & "*)"
+                sSearchFilter = sSearchFilter + "(sAMAccountName=" & sSearchPattern & ")"
             End If
             sSearchFilter = sSearchFilter & ")"
             ds.Filter = sSearchFilter
@@ -407,10 +408,11 @@ L1:
             sr = ds.FindOne()
 
             If (sr IsNot Nothing) Then
-                sLDAPUPN = sr.GetDirectoryEntry.Properties.Item("userPrincipalName").Value
+                srEntry = sr.GetDirectoryEntry()
+                sLDAPUPN = srEntry.Properties.Item("userPrincipalName").Value
                 ' From here on, sLDAPDC holds the distinguished name rather than the search path,
                 ' and the row shows it as column 13.
-                sLDAPDC = sr.GetDirectoryEntry.Properties.Item("distinguishedName").Value
+                sLDAPDC = srEntry.Properties.Item("distinguishedName").Value
 
                 If (sLDAPDC <> Nothing) Then
                     sLDAPDomain = ConvertDNToFQDN(sLDAPDC)
@@ -426,15 +428,17 @@ L1:
             ' Columns 8 to 14 are filled only when a directory match exists. Unmatched rows get them
             ' empty, so the row still has all fifteen columns.
             If sr IsNot Nothing Then
-                sQueryData = sQueryData & sr.GetDirectoryEntry().NativeGuid & vbTab & _
-                sr.GetDirectoryEntry.Properties.Item("sAMAccountName").Value & vbTab & _
-                sr.GetDirectoryEntry.Properties.Item("givenName").Value & vbTab & _
-                sr.GetDirectoryEntry.Properties.Item("sn").Value & vbTab & sLDAPDomain & vbTab & sLDAPDC & vbTab & sLDAPUPN
+                sQueryData = sQueryData & srEntry.NativeGuid & vbTab & _
+                srEntry.Properties.Item("sAMAccountName").Value & vbTab & _
+                srEntry.Properties.Item("givenName").Value & vbTab & _
+                srEntry.Properties.Item("sn").Value & vbTab & sLDAPDomain & vbTab & sLDAPDC & vbTab & sLDAPUPN
             Else
                 sQueryData = sQueryData & StrDup(6, vbTab)
             End If
 
             lstLDAPObjects.AddItem(sQueryData, -333)
+            If srEntry IsNot Nothing Then DirectCast(srEntry, IDisposable).Dispose()
+            DirectCast(ds.SearchRoot, IDisposable).Dispose()
         Next
 
         ' Initial order is by user id, column 1.
