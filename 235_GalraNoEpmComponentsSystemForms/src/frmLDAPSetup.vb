@@ -36,6 +36,7 @@ Friend Class frmLDAPSetup
     Dim mbDirty As Boolean
     Dim mbLoad As Boolean
     Dim mbRowInserted As Boolean
+    Dim mbSQLFailed As Boolean
 
     Public WriteOnly Property PracticeMode() As Boolean
         Set(ByVal Value As Boolean)
@@ -238,6 +239,7 @@ Friend Class frmLDAPSetup
         Cursor.Current = Cursors.Default
         Exit Sub
 ErrorHandler:
+        mbSQLFailed = True
         Call mcMisc.MMErrorMsg(Err, TypeName(Me), "SQL")
     End Sub
 
@@ -255,6 +257,16 @@ ErrorHandler:
         End With
         iRow = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
         GetNewUserID = mcTrans.Vars(1)
+    End Function
+
+    Private Function GetPasswordExpiry(ByVal oUser As UserPrincipal) As DateTime
+        ' The WinNT provider reports the domain's MaxPasswordAge in seconds; 0 or less sets no maximum.
+        If Not oUser.LastPasswordSet.HasValue Then Return DateTime.MaxValue
+        Using oEntry As New DirectoryServices.DirectoryEntry("WinNT://" & cmbDomain.Text, cmbDomain.Text & "\" & txtUsername.Text, txtPassword.Text)
+            Dim lMaxAge As Long = CLng(oEntry.InvokeGet("MaxPasswordAge"))
+            If lMaxAge <= 0 Then Return DateTime.MaxValue
+            Return oUser.LastPasswordSet.Value.AddSeconds(lMaxAge)
+        End Using
     End Function
 
     Private Sub frmLDAPSetup_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -396,6 +408,7 @@ ErrorHandler:
         Dim theuser As UserPrincipal
         Dim dc As String
         Dim timespan As TimeSpan
+        Dim oPrincipalContext As PrincipalContext = Nothing
 
         Try
             ' Builds the search root from the dotted domain, so "a.b.c" becomes "dc=a,dc=b,dc=c".
@@ -405,7 +418,7 @@ ErrorHandler:
                 sPath = sPath & "dc=" & dc & ","
             Next
             sPath = sPath.Substring(0, sPath.Length - 1)
-            Dim oPrincipalContext As New PrincipalContext(ContextType.Domain, cmbDomain.Text, sPath)
+            oPrincipalContext = New PrincipalContext(ContextType.Domain, cmbDomain.Text, sPath)
             theuser = New UserPrincipal(oPrincipalContext)
             ' Matches on SamAccountName. Zero or several matches fail the save, so exactly one
             ' account must be found.
@@ -428,13 +441,25 @@ ErrorHandler:
                 ElseIf userPrinciple.IsAccountLockedOut Then
                     errorMsg = String.Concat(errorMsg, "The account is locked.", Environment.NewLine)
                     success = False
-                ElseIf Not userPrinciple.PasswordNeverExpires Then
+                Else
                     If userPrinciple.AccountExpirationDate.HasValue Then
                         If userPrinciple.AccountExpirationDate < DateTime.Now Then
-                            errorMsg = String.Concat(errorMsg, "The account password has expired.", Environment.NewLine)
+                            errorMsg = String.Concat(errorMsg, "The account has expired.", Environment.NewLine)
                             success = False
                         Else
                             timespan = userPrinciple.AccountExpirationDate - DateTime.Now
+                            If timespan.Days <= 10 Then
+                                errorMsg = errorMsg & "The account will expire in " & timespan.Days & " days." & Environment.NewLine
+                            End If
+                        End If
+                    End If
+                    If Not userPrinciple.PasswordNeverExpires Then
+                        Dim passwordExpiry As DateTime = GetPasswordExpiry(userPrinciple)
+                        If passwordExpiry < DateTime.Now Then
+                            errorMsg = String.Concat(errorMsg, "The account password has expired.", Environment.NewLine)
+                            success = False
+                        ElseIf passwordExpiry <> DateTime.MaxValue Then
+                            timespan = passwordExpiry - DateTime.Now
                             If timespan.Days <= 10 Then
                                 errorMsg = errorMsg & "The account password will expire in " & timespan.Days & "days." & Environment.NewLine
                             End If
@@ -449,21 +474,31 @@ ErrorHandler:
                 If username <> Nothing Then
                     message = username.Substring(0, username.IndexOf("@"))
                     username = username.Substring((username.IndexOf("@")) + 1) 'Domain
+                Else
+                    message = txtUsername.Text
+                    username = cmbDomain.Text
                 End If
             End If
 
         Catch ex As Exception
             success = False
             errorMsg = String.Concat(errorMsg, "Error authenticating user. ", ex.Message, Environment.NewLine)
+        Finally
+            If userPrinciple IsNot Nothing Then userPrinciple.Dispose()
+            If users IsNot Nothing Then users.Dispose()
+            If userSearch IsNot Nothing Then userSearch.Dispose()
+            If theuser IsNot Nothing Then theuser.Dispose()
+            If oPrincipalContext IsNot Nothing Then oPrincipalContext.Dispose()
         End Try
 
         ' This bind runs even when the lookup above failed, so both sets of errors are collected
         ' into one message. Reading NativeObject forces the bind, which checks the entered
         ' password.
         Try
-            Dim entry As New DirectoryServices.DirectoryEntry("LDAP://" & cmbDomain.Text, cmbDomain.Text & "\" & txtUsername.Text, txtPassword.Text, DirectoryServices.AuthenticationTypes.Secure)
-            Dim nativeObject As Object = entry.NativeObject
-            'the bind worked, so the password is correct!
+            Using entry As New DirectoryServices.DirectoryEntry("LDAP://" & cmbDomain.Text, cmbDomain.Text & "\" & txtUsername.Text, txtPassword.Text, DirectoryServices.AuthenticationTypes.Secure)
+                Dim nativeObject As Object = entry.NativeObject
+                'the bind worked, so the password is correct!
+            End Using
         Catch ex As Exception
             success = False
             errorMsg = String.Concat(errorMsg, "Error authenticating user. ", ex.Message, Environment.NewLine)
@@ -474,17 +509,23 @@ ErrorHandler:
         If success Then
             ' The domain and username from the directory replace the typed values before
             ' encryption and SQL("UPDATE"), so the row is stored under the directory's spelling.
+            mbLoad = True
             cmbDomain.Text = username
             txtUsername.Text = message
+            msCurrentDomain = cmbDomain.Text
+            mbLoad = False
             ' The account name used for salting is the part of the UserPrincipalName before "@",
             ' not the text the user typed.
             msEncryptedPwd = GetEncryptedValue(txtPassword.Text, message)
             ' A new id is fetched on every save, but it is only used when no proxy row exists yet.
             msNewUserID = GetNewUserID()
+            mbSQLFailed = False
             SQL("UPDATE")
-            MessageBox.Show("LDAP Proxy Account seccussfully updated!")
-            meEditMode = EditModes.modeSelectDomain
-            SetControls()
+            If Not mbSQLFailed Then
+                MessageBox.Show("LDAP Proxy Account seccussfully updated!")
+                meEditMode = EditModes.modeSelectDomain
+                SetControls()
+            End If
         Else
             MessageBox.Show(errorMsg)
         End If
