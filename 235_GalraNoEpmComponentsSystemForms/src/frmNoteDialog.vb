@@ -15,6 +15,7 @@ Public Class frmNoteDialog
 	Private msTemplateID As String = String.Empty
     Private mbPracLogo, mbPracFooter As Boolean
     Private mclstTemplate As New GalraNo.Epm.Components.ListBox.MITAREXListBox
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 
     Sub New(oMisc As Misc.MITAREXMisc, oODBC As Odbc.NGEPMCDB, oPlaybook As Playbook.MITAREXPlayBook, oSecurity As Security.MITAREXSecurity)
 
@@ -69,9 +70,9 @@ Public Class frmNoteDialog
         editor = mcODBC.GetUserPref(PreferenceKeyID.mmDefNoteEditor, True)
         If editor <> Nothing Then
             mcMisc.ComboFindString(cboEditor, editor, 1)
-            ' If the saved default editor is not in the list, the method returns here and
+            ' If the saved default editor is not in the list, the editor steps are skipped and
             ' miEditorEnum stays 0.
-            If cboEditor.ListIndex = -1 Then Exit Sub
+            If cboEditor.ListIndex <> -1 Then
             ' The editor enum is the first tab-separated field of the item's tag.
             mmResult = mcMisc.StringParse(cboEditor.ListItems(cboEditor.ListIndex).TagVariant, vbTab, 1, 1)
             Select Case mmResult
@@ -87,6 +88,7 @@ Public Class frmNoteDialog
                     mbPracFooter = True
                     miEditorEnum = mcMisc.mmNoteWPWord
             End Select
+            End If
         End If
         ' Without sign permission the seal box is disabled.
         If mcSecurity.CheckOperation(Security.PermPosOperation.ngSealChartNotesSecure) = False Then
@@ -159,7 +161,11 @@ Public Class frmNoteDialog
 		GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdCancel, "")
         GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdOK, "")
         ' The window icon comes from the picture box image, so that image must be a Bitmap.
-        Me.Icon = System.Drawing.Icon.FromHandle(ctype(imgForm.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgForm.Image, System.Drawing.Bitmap).GetHicon
+        Using tmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(tmpIcon.Clone(), System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 	End Sub
 	
 	Private Sub MMSetupListBoxes()
