@@ -277,6 +277,7 @@ ErrorHandler:
 					Case VB.MsgBoxResult.No
 						Return
 					Case Else
+						cmdOK_Click(cmdOK, New EventArgs())
 						If mbDirty Then
 							Cancel = True
 							Return
