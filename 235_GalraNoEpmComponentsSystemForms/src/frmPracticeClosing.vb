@@ -30,6 +30,8 @@ Friend Class frmPracticeClosing
     Dim msMinClosingDate As String
     Dim mbForceUnload As Boolean
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Public Property Dirty() As Boolean
         Get
             Dirty = mbDirty
@@ -261,7 +263,9 @@ Fin:
         Images.MITAREXImages.SetupImage(imgForm, "PRACTICECLOSING")
 
         ' The form icon is made from the loaded image, which must be a Bitmap.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgForm.Image, System.Drawing.Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgForm.Image, System.Drawing.Bitmap).GetHicon()
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
         SQL("SELECT")
 
