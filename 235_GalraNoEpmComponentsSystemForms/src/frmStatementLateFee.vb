@@ -375,7 +375,9 @@ Friend Class frmStatementLateFee
     GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(imgState, "STATEMENTS")
     ' The form icon comes from the bitmap SetupImage loads on the line above, so that call must
     ' come first.
-    Me.Icon = System.Drawing.Icon.FromHandle(CType(imgState.Image, System.Drawing.Bitmap).GetHicon)
+    Dim hIcon As IntPtr = CType(imgState.Image, System.Drawing.Bitmap).GetHicon
+    Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+    DestroyIcon(hIcon)
 
     Select Case myMode
       Case mmModePreference
@@ -604,6 +606,8 @@ Friend Class frmStatementLateFee
     saTemp = Nothing
 
   End Sub
+
+  Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 
   Private Shared Function QuoteLiteral(ByVal sValue As String) As String
     'Doubles single quotes so the value stays inside its SQL string literal
