@@ -433,7 +433,7 @@ Public Class NGEPMCREFSegments
         REFSvcProvSecIDQualProvCommNbr = 13
         REFSvcProvSecIDQualProvSiteNbr = 14
         REFSvcProvSecIDQualLocationNbr = 15
-        REFSvcProvSecIDQualSSNNbr = 15
+        REFSvcProvSecIDQualSSNNbr = 19
         REFSvcProvSecIDQualFedTaxNbr = 16
         REFSvcProvSecIDQualUSINNbr = 17
         REFSvcProvSecIDQualStateIndAccProvNbr = 18
