@@ -1152,8 +1152,8 @@ Partial Module modActDtl
             "person_nbr = LTRIM(RTRIM(per.person_nbr))~ " & _
             "patient_age_unformatted = " & IIf(gcODBC.DBMS = DBMSList.Oracle, "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, getdate()) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END") & "~" & _
             " patient_age_dos_unformatted = " & IIf(gcODBC.DBMS = DBMSList.Oracle, "TO_CHAR(FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, begin_date_of_service) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(begin_date_of_service)*100 + DAY(begin_date_of_service)) ) THEN 1 ELSE 0 END") & "~" & _
-            " Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " & "~" & _
-            " patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END  " & " " & _
+            " Patient_age_in_months  =" & IIf(gcODBC.DBMS = DBMSList.Oracle, "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END") & " " & "~" & _
+            " patient_age_in_months_on_dos=" & IIf(gcODBC.DBMS = DBMSList.Oracle, "FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END") & "  " & " " & _
             "FROM person per, patient p " & _
             "WHERE " & msFinTmpTbl & ".person_id = per.person_id and per.person_id = p.person_id and p.practice_id = " & msFinTmpTbl & ".practice_id "
         sSQL = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
@@ -1181,8 +1181,8 @@ Partial Module modActDtl
             "person_nbr = LTRIM(RTRIM(per.person_nbr))~ " & _
             "patient_age_unformatted = " & IIf(gcODBC.DBMS = DBMSList.Oracle, "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, getdate()) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END") & "~" & _
             " patient_age_dos_unformatted = " & IIf(gcODBC.DBMS = DBMSList.Oracle, "TO_CHAR(FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, begin_date_of_service) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(begin_date_of_service)*100 + DAY(begin_date_of_service)) ) THEN 1 ELSE 0 END") & "~" & _
-            " Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " & "~" & _
-            " patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END " & " " & _
+            " Patient_age_in_months  =" & IIf(gcODBC.DBMS = DBMSList.Oracle, "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END") & " " & "~" & _
+            " patient_age_in_months_on_dos=" & IIf(gcODBC.DBMS = DBMSList.Oracle, "FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END") & " " & " " & _
             "FROM accounts ac, person per " & _
             "WHERE " & msFinTmpTbl & ".source_type in ('A','B') and " & _
             msFinTmpTbl & ".person_id is null and " & _
@@ -1683,6 +1683,7 @@ Partial Module modActDtl
         ' reached through detail_id. Only rows tied to an encounter get them.
         sSQL = "UPDATE " & msFinTmpTbl & " " & _
             "SET primary_payer_name = pp.payer_name~ " & _
+            "primary_payer_id = pp.payer_id~ " & _
             "primary_payer_address_line_1 = pp.address_line_1~ " & _
             "primary_payer_address_line_2 = pp.address_line_2~ " & _
             "primary_payer_state = pp.state~ " & _
@@ -2108,7 +2109,7 @@ Partial Module modActDtl
                "WHERE " & msFinTmpTbl & ".ud_demo11_id = ml.mstr_list_item_id and " & _
                "mstr_list_type = 'ud_demo11' and " & _
                msFinTmpTbl & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(128).Sql = sSQL
+        gacTransTS(128).Sql = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
 
         sSQL = "UPDATE " & msFinTmpTbl & " SET " & _
                msFinTmpTbl & ".ud_demo12 = ml.mstr_list_item_desc " & _
@@ -2116,7 +2117,7 @@ Partial Module modActDtl
                "WHERE " & msFinTmpTbl & ".ud_demo12_id = ml.mstr_list_item_id and " & _
                "mstr_list_type = 'ud_demo12' and " & _
                msFinTmpTbl & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(129).Sql = sSQL
+        gacTransTS(129).Sql = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
 
         sSQL = "UPDATE " & msFinTmpTbl & " SET " & _
                msFinTmpTbl & ".ud_demo13 = ml.mstr_list_item_desc " & _
@@ -2124,7 +2125,7 @@ Partial Module modActDtl
                "WHERE " & msFinTmpTbl & ".ud_demo13_id = ml.mstr_list_item_id and " & _
                "mstr_list_type = 'ud_demo13' and " & _
                msFinTmpTbl & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(130).Sql = sSQL
+        gacTransTS(130).Sql = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
 
         sSQL = "UPDATE " & msFinTmpTbl & " SET " & _
                msFinTmpTbl & ".ud_demo14 = ml.mstr_list_item_desc " & _
@@ -2132,7 +2133,7 @@ Partial Module modActDtl
                "WHERE " & msFinTmpTbl & ".ud_demo14_id = ml.mstr_list_item_id and " & _
                "mstr_list_type = 'ud_demo14' and " & _
                msFinTmpTbl & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(131).Sql = sSQL
+        gacTransTS(131).Sql = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
 
         sSQL = Nothing
         sSQL = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
