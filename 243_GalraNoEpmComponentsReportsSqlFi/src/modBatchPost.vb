@@ -93,8 +93,9 @@ Module modBatchPost
 			End If
 			gacTransTS(2).Sql = sSQL
 		Else 'sub batch
-			sSQL = "INSERT into " & sTempTableName & " " & "SELECT bg.practice_id, bg.batch_group_nbr, bg.batch_group_date, bg.description, bt.Batch_Nbr, bt.Batch_Date, bt.description, lmstr.location_name,tr.Tran_Date, tr.source_type, ct.description, tr.Source_ID, null, tr.person_id, TCM.description, tr.type, null, tr.Tran_Amt, tr.payer_id, pp.payer_name, tr.tracking_desc_40, tr.batch_item_nbr, tr.closing_date, null, tr.trans_id, 'N', tr.transaction_notes,bt.trans_batch_category_id,null, tr.reconciled_ind, bt.optik_batch_ind  "
-			sSQL = sSQL & "FROM batch_groups bg, batches bt, transactions tr, tran_code_mstr TCM, person_payer pp, code_tables ct ,location_mstr lmstr"
+			sSQL = "INSERT into " & sTempTableName & " " & "SELECT bg.practice_id, bg.batch_group_nbr, bg.batch_group_date, bg.description, bt.Batch_Nbr, bt.Batch_Date, bt.description, null, null,tr.Tran_Date, tr.source_type, ct.description, tr.Source_ID, null, tr.person_id, TCM.description, tr.type, null, tr.Tran_Amt, tr.payer_id, pp.payer_name, tr.tracking_desc_40, tr.batch_item_nbr, tr.closing_date, null, tr.trans_id, 'N', p.practice_name, bt.ent_batch_nbr, bt.ent_batch_date, tr.transaction_notes,bt.trans_batch_category_id,null, tr.reconciled_ind, bt.optik_batch_ind  "
+			sSQL = sSQL & "FROM batch_groups bg, batches bt, transactions tr LEFT JOIN tran_code_mstr TCM ON(tr.tran_code_id = TCM.tran_code_id) LEFT JOIN person_payer pp ON (tr.person_payer_id = pp.person_payer_id) LEFT JOIN practice p on tr.practice_id = p.practice_id, code_tables ct "
+			sSQL = sSQL & "WHERE (bg.practice_id = '" & IIf(Len(sPracID) > 0, Replace(sPracID, "'", "''"), gcMisc.PracticeID) & "') AND bg.batch_group_nbr = '" & Replace(sBatchNbr, "'", "''") & "' AND bg.batch_group_date = '" & Replace(sBatchDate, "'", "''") & "' AND bt.batch_nbr = '" & Replace(sSubBatchNbr, "'", "''") & "' AND bg.practice_id = bt.practice_id and bg.batch_group_nbr = bt.batch_group_nbr AND bg.batch_group_date = bt.batch_group_date AND bt.practice_id = tr.practice_id AND bt.batch_nbr = tr.batch_nbr AND bt.batch_date = tr.batch_date AND (tr.source_type = CT.code and CT.code_type = 'sys_source')"
 			gacTransTS(2).Sql = sSQL
 		End If
 		
