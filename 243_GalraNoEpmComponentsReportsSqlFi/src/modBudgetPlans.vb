@@ -516,7 +516,7 @@ Module modBudgetPlans
                                   "county_desc, country_desc, contact, contact_phone, contact_phone_ext, process_date, budget_type_desc, budget_cycle_desc, " & _
                                   "budget_start_date, budget_due_date, last_budget_letter_date, budget_delinquent_date, budget_defunct_date, " & _
                                   "budget_termination_date, budget_num_payments, budget_payment_amt, budget_total_amt, budget_remaining_amt, " & _
-                                  "tmp.create_timestamp, creator_name, tmp.modify_timestamp, sig_name, tmp.practice_id, guar_type, guar_id, " & _
+                                  "tmp.create_timestamp, creator_name, tmp.modify_timestamp, modify_name, tmp.practice_id, guar_type, guar_id, " & _
                                   "acct_id, source_type, "
             .Columns = .Columns & "uds_homeless_status_desc, uds_migrant_worker_status_desc, uds_language_barrier_desc, uds_primary_med_coverage_desc, uds_race_desc, " & _
                                      "uds_ethnicity_desc, uds_tribal_affiliation_desc, uds_blood_quantum_desc, uds_school_hlth_ctr_desc, " & _
