@@ -64,7 +64,7 @@ Module modBudgetProcess
       For iTables = 0 To sArgs.Length - 1
         TempValue = sArgs(iTables)
         If TempValue = "first" Then
-          sCheckOption += "bpd.queue_first_letter_ind = 'Y' "
+          sCheckOption += IIf(sCheckOption.Length > 0, "OR", "") + " bpd.queue_first_letter_ind = 'Y' "
         ElseIf TempValue = "normal" Then
           ' Each later match is joined to the earlier text with OR. For example, "normal,final"
           ' builds " bpd.queue_normal_letter_ind = 'Y' OR bpd.queue_final_letter_ind = 'Y' ".
@@ -699,7 +699,7 @@ Module modBudgetProcess
     With gacColumns(15)
       .ColumnName = "Contact Ph"
       .ColumnWidth = 0
-      .FilterColumn = "contact_phone, contact_extension"
+      .FilterColumn = "contact_phone, contact_phone_ext"
       .FormatCol = 12
       .ColumnAlias = 886
     End With
