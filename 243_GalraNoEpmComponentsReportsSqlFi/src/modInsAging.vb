@@ -508,7 +508,7 @@ Partial Module modInsAging
         lsSQL = lsSQL & "re.provider_subgrouping1_id, re.provider_subgrouping2_id, ep.person_payer_id, "
         lsSQL = lsSQL & "pe.rendering_provider_id, pe.enc_nbr, c.referring_id, c.referring_name, payer_subgrouping1_id, "
         lsSQL = lsSQL & "payer_subgrouping2_id, pe.facility_location_id, outsource_ind, outsource_date, outsource_agency_id, pe.fqhc_enc_ind, "
-        lsSQL = lsSQL & "pe.uds_homeless_status_id, "
+        lsSQL = lsSQL & "per.uds_homeless_status_id, "
         lsSQL = lsSQL & "uds_migrant_worker_status_id, "
         lsSQL = lsSQL & "uds_language_barrier_id, "
         lsSQL = lsSQL & "uds_primary_med_coverage_id, per.person_nbr, pe.mrkt_plan_id, pe.mrkt_source_id, pe.mrkt_source_type, "
@@ -1973,8 +1973,8 @@ Partial Module modInsAging
 
         lsSQL = lsSQL & "SET patient_age_unformatted = " & IIf(gcODBC.DBMS = DBMSList.Oracle, "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, getdate()) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END")
         lsSQL = lsSQL & "~ patient_age_dos_unformatted = " & IIf(gcODBC.DBMS = DBMSList.Oracle, "TO_CHAR(FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, begin_date_of_service) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(begin_date_of_service)*100 + DAY(begin_date_of_service)) ) THEN 1 ELSE 0 END") & " "
-        lsSQL = lsSQL & "~Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END "
-        lsSQL = lsSQL & "~ patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END " & " "
+        lsSQL = lsSQL & "~Patient_age_in_months  =" & IIf(gcODBC.DBMS = DBMSList.Oracle, "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END") & " "
+        lsSQL = lsSQL & "~ patient_age_in_months_on_dos=" & IIf(gcODBC.DBMS = DBMSList.Oracle, "FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END") & " " & " "
         lsSQL = lsSQL & "FROM person per "
         lsSQL = lsSQL & "WHERE " & lsFinClass & ".person_id = per.person_id "
         lsSQL = gcODBC.OracleUpdateStatementConversion(lsSQL, "~")
@@ -2047,7 +2047,7 @@ Partial Module modInsAging
         lsSQL = lsSQL & "WHERE " & lsFinClass & ".ud_demo11_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo11' and "
         lsSQL = lsSQL & lsFinClass & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
 
-        gacTransTS(114).Sql = lsSQL
+        gacTransTS(114).Sql = gcODBC.OracleUpdateStatementConversion(lsSQL, "~")
 
         lsSQL = "UPDATE " & lsFinClass & " SET "
         lsSQL = lsSQL & lsFinClass & ".ud_demo12 = ml.mstr_list_item_desc "
@@ -2055,7 +2055,7 @@ Partial Module modInsAging
         lsSQL = lsSQL & "WHERE " & lsFinClass & ".ud_demo12_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo12' and "
         lsSQL = lsSQL & lsFinClass & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
 
-        gacTransTS(115).Sql = lsSQL
+        gacTransTS(115).Sql = gcODBC.OracleUpdateStatementConversion(lsSQL, "~")
 
         lsSQL = "UPDATE " & lsFinClass & " SET "
         lsSQL = lsSQL & lsFinClass & ".ud_demo13 = ml.mstr_list_item_desc "
@@ -2063,7 +2063,7 @@ Partial Module modInsAging
         lsSQL = lsSQL & "WHERE " & lsFinClass & ".ud_demo13_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo13' and "
         lsSQL = lsSQL & lsFinClass & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
 
-        gacTransTS(116).Sql = lsSQL
+        gacTransTS(116).Sql = gcODBC.OracleUpdateStatementConversion(lsSQL, "~")
 
         lsSQL = "UPDATE " & lsFinClass & " SET "
         lsSQL = lsSQL & lsFinClass & ".ud_demo14 = ml.mstr_list_item_desc "
@@ -2071,7 +2071,7 @@ Partial Module modInsAging
         lsSQL = lsSQL & "WHERE " & lsFinClass & ".ud_demo14_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo14' and "
         lsSQL = lsSQL & lsFinClass & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
 
-        gacTransTS(117).Sql = lsSQL
+        gacTransTS(117).Sql = gcODBC.OracleUpdateStatementConversion(lsSQL, "~")
 
         lsSQL = Nothing
         lsSQL = gcODBC.OracleUpdateStatementConversion(lsSQL, "~")
@@ -3158,7 +3158,7 @@ Partial Module modInsAging
                         "policy_nbr, group_nbr, charge_status, charge_status_desc, " & _
                         "begin_date_of_service, end_date_of_service, closing_date, billable_timestamp, pat_resp_date, " & _
                         "pre_list_ind, pre_list_eff_date, agency_desc, " & _
-                        "final_bill_date, last_bill_date, credit_date, fqhc_enc_ind, pe.statement_counter, " & _
+                        "final_bill_date, last_bill_date, credit_date, fqhc_enc_ind, f.statement_counter, " & _
                         "f.create_timestamp, service_item_id, service_item_desc, modifier_1, modifier_2, modifier_3, " & _
                         "modifier_4, icd9cm_code_id, icd9cm_code_id_2, icd9cm_code_id_3, " & _
                         "icd9cm_code_id_4, icd9cm_code_desc, icd9cm_code_desc_2, icd9cm_code_desc_3, " & _
