@@ -100,11 +100,11 @@ Module modMngCare
         ' null.
         sMMInsert = "INSERT into " & sADTemp & " (practice_id, source_id, charge_id, charge_amt, ffs_charge_amt, begin_date_of_service, payer_id, payer_name, fin_class_id, fin_class_desc, rendering_provider_id, cpt4_code_id) "
         sMMInsert &= "SELECT c.practice_id, c.source_id, c.charge_id, c.amt, c.amt, c.begin_date_of_service, ep.payer_id, p.payer_name, fin_class_id, ml.mstr_list_item_desc, c.rendering_id, c.cpt4_code_id "
-        sMMInsert &= "FROM charges c, " & sPRTemp & " p, " & sAPTemp & " ap, " & sFCTemp & " fc, encounter_payer ep, payer_mstr p, mstr_lists ml "
+        sMMInsert &= "FROM charges c, " & sPRTemp & " pr, " & sAPTemp & " ap, " & sFCTemp & " fc, encounter_payer ep, payer_mstr p, mstr_lists ml "
         ' Only the encounter payer with cob = 1 is joined, so a charge does not repeat once per
         ' payer on the encounter. The joins to the payer, provider and financial class temp tables
         ' keep only charges whose values appear in those tables.
-        sMMInsert &= "WHERE c.practice_id = p.practice_id AND (c.rendering_id = ap.provider_id) AND (c.practice_id = ep.practice_id and c.source_id = ep.enc_id AND ep.cob = 1) AND c.source_type = 'V' AND ep.payer_id = p.payer_id AND p.financial_class = fc.fin_class_id AND p.financial_class = ml.mstr_list_item_id "
+        sMMInsert &= "WHERE c.practice_id = pr.practice_id AND (c.rendering_id = ap.provider_id) AND (c.practice_id = ep.practice_id and c.source_id = ep.enc_id AND ep.cob = 1) AND c.source_type = 'V' AND ep.payer_id = p.payer_id AND p.financial_class = fc.fin_class_id AND p.financial_class = ml.mstr_list_item_id "
         ' Grouping on every selected column collapses duplicate rows that the joins can produce,
         ' leaving one row per charge and payer combination.
         sMMInsert &= "GROUP BY c.practice_id, c.source_id, c.charge_id, c.amt, begin_date_of_service, ep.payer_id, payer_name, fin_class_id, ml.mstr_list_item_desc, rendering_id, c.cpt4_code_id "
@@ -113,7 +113,7 @@ Module modMngCare
 
         'Update 1 - charges
         sMMSql = "UPDATE " & sADTemp & " "
-        sMMSql &= "SET cap_charge_amt = f.charge_amt, ffs_charge_amt = 0 "
+        sMMSql &= "SET cap_charge_amt = " & sADTemp & ".charge_amt, ffs_charge_amt = 0 "
         sMMSql &= "FROM contract_links cl, fee_schedules fee "
         sMMSql &= "WHERE " & sADTemp
         sMMSql &= ".cpt4_code_id = fee.cpt4_code_id and "
@@ -165,7 +165,7 @@ Module modMngCare
         sMMSql = "UPDATE " & sADTemp & " "
         ' percent_nonpar is converted to numeric before the divide so it is not done in integer
         ' arithmetic, where 80/100 would give 0.
-        sMMSql &= "SET ffs_rcts_exp = (f.charge_amt * (" & gcODBC.GetDBConvert("fee.percent_nonpar", "numeric", "") & "/100)) "
+        sMMSql &= "SET ffs_rcts_exp = (" & sADTemp & ".charge_amt * (" & gcODBC.GetDBConvert("fee.percent_nonpar", "numeric", "") & "/100)) "
         sMMSql &= "FROM contract_links cl, fee_schedules fee "
         sMMSql &= "WHERE " & sADTemp
         sMMSql &= ".cpt4_code_id = fee.cpt4_code_id and "
@@ -181,7 +181,7 @@ Module modMngCare
 
         'Update 4 - ffs rcts rec
         sMMSql = "UPDATE " & sADTemp & " "
-        sMMSql &= "SET ffs_rcts_rec = td.paid_amt "
+        sMMSql &= "SET ffs_rcts_rcv = (select sum(td2.paid_amt) from trans_detail td2 where td2.charge_id = " & sADTemp & ".charge_id) "
         sMMSql &= "FROM trans_detail td "
         sMMSql &= "WHERE " & sADTemp & ".charge_id = td.charge_id "
 
