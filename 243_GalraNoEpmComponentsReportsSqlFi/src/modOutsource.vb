@@ -539,9 +539,9 @@ Module modOutsource
             "uds_consent_to_treat_date = per.uds_consent_to_treat_date~ " + _
             "community_code_id = per.community_code_id~ " + _
             "primary_dental_prov_id = per.primary_dental_prov_id~ " + _
-            " Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " + _
+            " Patient_age_in_months  =" & IIf(gcODBC.DBMS = DBMSList.ORACLE11G, "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END") & " " + _
             "~ " + _
-            "patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END  " + _
+            "patient_age_in_months_on_dos=" & IIf(gcODBC.DBMS = DBMSList.ORACLE11G, "FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END") & "  " + _
             " " +
             "FROM person per, patient pat " & _
             "WHERE " & sChargeTTN & ".person_id = per.person_id and " & sChargeTTN & ".practice_id = pat.practice_id and per.person_id = pat.person_id"
@@ -1142,17 +1142,17 @@ Module modOutsource
         sSql = sSql & "FROM mstr_lists ml, practice p " &
             "WHERE " & sChargeTTN & ".ud_demo11_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo11' and " &
             sChargeTTN & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(77).Sql = sSql
+        gacTransTS(77).Sql = gcODBC.OracleUpdateStatementConversion(sSql, "~")
 
         sSql = "UPDATE " & sChargeTTN & " SET " & sChargeTTN & ".ud_demo12 = ml.mstr_list_item_desc "
         sSql = sSql & "FROM mstr_lists ml, practice p " & _
             "WHERE " & sChargeTTN & ".ud_demo12_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo12' and " & sChargeTTN & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(78).Sql = sSql
+        gacTransTS(78).Sql = gcODBC.OracleUpdateStatementConversion(sSql, "~")
 
         sSql = "UPDATE " & sChargeTTN & " SET " & sChargeTTN & ".ud_demo13 = ml.mstr_list_item_desc "
         sSql = sSql & "FROM mstr_lists ml, practice p " & _
             "WHERE " & sChargeTTN & ".ud_demo13_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo13' and " & sChargeTTN & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(79).Sql = sSql
+        gacTransTS(79).Sql = gcODBC.OracleUpdateStatementConversion(sSql, "~")
 
         ' Statement 80 is the last one stored; the ud_demo14 column points at it.
         sSql = "UPDATE " & sChargeTTN & " SET " & sChargeTTN & ".ud_demo14 = ml.mstr_list_item_desc "
@@ -1160,7 +1160,7 @@ Module modOutsource
         ' 46 they leave rows without a match untouched.
         sSql = sSql & "FROM mstr_lists ml, practice p " & _
             "WHERE " & sChargeTTN & ".ud_demo14_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo14' and " & sChargeTTN & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(80).Sql = sSql
+        gacTransTS(80).Sql = gcODBC.OracleUpdateStatementConversion(sSql, "~")
 
         'Clear out the transaction table
         gcTrans = New MITAREXTransType
@@ -1182,7 +1182,7 @@ Module modOutsource
                 "relation_desc, patient_type_desc, service_item_id, service_item_description, cpt4_code_id, cpt4_description, modifier_1, modifier_2, modifier_3, modifier_4, narrative, " & _
                 "icd9cm_code_id, icd9cm_code_id_2, icd9cm_code_id_3, icd9cm_code_id_4, " & _
                 "icd9cm_code_desc, icd9cm_code_desc_2, icd9cm_code_desc_3, icd9cm_code_desc_4, notes, override_ind, unit_price, extended_amt, quantity, " & _
-                "cob1_amt, cob2_amt, cob3_amt, pat_amt, quad_dec, tooth_desc, surface_description, form_desc, " & _
+                "cob1_amt, cob2_amt, cob3_amt, pat_amt, quad_desc, tooth_desc, surface_description, form_desc, " & _
                 "rvu1, rvu1_total, rvu2, rvu2_total, rvu3, rvu3_total, rvu4, rvu4_total, rvu5, rvu5_total, rvu6, rvu6_total, rvu7, rvu7_total, rvu8, rvu8_total, " & _
                 "department_desc, modality_desc, component_desc, place_of_service_desc, revenue_code, aftercare_days, " & _
                 "payer_name, financial_class_desc, attend_phys_name, provider_subgrp1_desc, provider_subgrp2_desc, " & _
@@ -2863,7 +2863,7 @@ Module modOutsource
             .ColumnWidth = IIf(gcODBC.GetEnterprisePref(4084, False), 0, -1)
             .FilterColumn = "enc_homeless_status_desc"
             .ColumnAlign = eAlign.Left
-            .SQLStatement = "15,110"
+            .SQLStatement = "15,75"
             .ColumnAlias = eColAlias.enc_homeless_status
         End With
         nIndex += 1
