@@ -164,7 +164,7 @@ Module modPreList
         sATrans += "SET begin_date_of_service = "
         sATrans += "(SELECT TOP 1 " & sTempTbl01 & ".begin_date_of_service "
         sATrans += " FROM " & sTempTbl01
-        sATrans += " WHERE " & sTempTbl & ".patient_person_id = " & sTempTbl01 & ".patient_person_id "
+        sATrans += " WHERE " & sTempTbl & ".enc_id = " & sTempTbl01 & ".enc_id "
         sATrans += " ORDER BY 1)"
         sATrans = gcODBC.OracleUpdateStatementConversion(sATrans, "~")
         gacTransTS(7).Sql = sATrans
@@ -199,8 +199,14 @@ Module modPreList
          "uds_descendancy_id = per.uds_decendancy_id~ uds_ihs_elig_status_id = per.uds_ihs_elig_status_id~ " & _
          "uds_tribal_class_id = per.uds_tribal_class_id~ uds_consent_to_treat_date = per.uds_consent_to_treat_date~ " & _
          "community_code_id = per.community_code_id~ primary_dental_prov_id = per.primary_dental_prov_id~  " & _
-         "Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " & _
-         "~ patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END  " & _
+         "Patient_age_in_months  =" & _
+         IIf(gcODBC.DBMS = 1, _
+         "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd')))", _
+         "DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END ") & _
+         "~ patient_age_in_months_on_dos=" & _
+         IIf(gcODBC.DBMS = 1, _
+         "FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd')))", _
+         "DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END  ") & _
          " "
         sATrans += "FROM person per "
         sATrans += "WHERE " & sTempTbl & ".patient_person_id = per.person_id "
@@ -213,18 +219,7 @@ Module modPreList
          "guar_dob = per.date_of_birth~ " & _
          "guar_age = per.date_of_birth~ guar_address1 = per.address_line_1~ guar_address2 = per.address_line_2~ guar_city = per.city~ guar_state = per.state~ " & _
          "guar_county_id = per.county_id~ guar_country_id = per.country_id~ guar_zip = per.zip~ guar_home_phone = per.home_phone~ " & _
-         "guar_day_phone = per.day_phone~ guar_day_phone_ext = per.day_phone_ext~ guar_ssn = per.ssn~ guar_email_address = per.email_address~ patient_age_unformatted = " & _
-         IIf(gcODBC.DBMS = 1, _
-         "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))/12))", _
-         "DATEDIFF(YY, per.date_of_birth, getdate()) - CASE WHEN( (MONTH(per.date_of_birth)*100 + " & _
-         "DAY(per.date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END") & _
-         "~ patient_age_dos_unformatted = " & _
-         IIf(gcODBC.DBMS = 1, _
-         "TO_CHAR(FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd'))/12))", _
-         "DATEDIFF(YY, per.date_of_birth, begin_date_of_service) - CASE WHEN( (MONTH(per.date_of_birth)*100 + " & _
-         "DAY(per.date_of_birth)) > (MONTH(begin_date_of_service)*100 + " & _
-         "DAY(begin_date_of_service)) ) THEN 1 ELSE 0 END") & " "
-        sATrans += "~Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END ~ patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END   "
+         "guar_day_phone = per.day_phone~ guar_day_phone_ext = per.day_phone_ext~ guar_ssn = per.ssn~ guar_email_address = per.email_address "
         sATrans += "FROM person per "
         sATrans += "WHERE " & sTempTbl & ".guar_id = per.person_id AND " & sTempTbl & ".guar_type = 'P'"
         sATrans = gcODBC.OracleUpdateStatementConversion(sATrans, "~")
@@ -528,21 +523,25 @@ Module modPreList
         sATrans = "UPDATE " & sTempTbl & " SET " & sTempTbl & ".ud_demo11 = ml.mstr_list_item_desc "
         sATrans += "FROM mstr_lists ml, practice p "
         sATrans += "WHERE " & sTempTbl & ".ud_demo11_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo11' and " & sTempTbl & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
+        sATrans = gcODBC.OracleUpdateStatementConversion(sATrans, "~")
         gacTransTS(51).Sql = sATrans
 
         sATrans = "UPDATE " & sTempTbl & " SET " & sTempTbl & ".ud_demo12 = ml.mstr_list_item_desc "
         sATrans += "FROM mstr_lists ml, practice p "
         sATrans += "WHERE " & sTempTbl & ".ud_demo12_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo12' and " & sTempTbl & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
+        sATrans = gcODBC.OracleUpdateStatementConversion(sATrans, "~")
         gacTransTS(52).Sql = sATrans
 
         sATrans = "UPDATE " & sTempTbl & " SET " & sTempTbl & ".ud_demo13 = ml.mstr_list_item_desc "
         sATrans += "FROM mstr_lists ml, practice p "
         sATrans += "WHERE " & sTempTbl & ".ud_demo13_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo13' and " & sTempTbl & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
+        sATrans = gcODBC.OracleUpdateStatementConversion(sATrans, "~")
         gacTransTS(53).Sql = sATrans
 
         sATrans = "UPDATE " & sTempTbl & " SET " & sTempTbl & ".ud_demo14 = ml.mstr_list_item_desc "
         sATrans += "FROM mstr_lists ml, practice p "
         sATrans += "WHERE " & sTempTbl & ".ud_demo14_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo14' and " & sTempTbl & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
+        sATrans = gcODBC.OracleUpdateStatementConversion(sATrans, "~")
         gacTransTS(54).Sql = sATrans
 
         'Create the statements for the temp table that the transctions are happening against.
@@ -556,6 +555,7 @@ Module modPreList
                     "patient_ssn, patient_home_phone, patient_day_phone, patient_day_phone_ext, patient_sex_desc, " & _
                     "patient_dob, patient_age, patient_age_unformatted, patient_age_dos_unformatted, patient_email_address, " & _
                     "ud_demo1, ud_demo2, ud_demo3, ud_demo4, ud_demo5, ud_demo6, ud_demo7, ud_demo8, ud_demo9, ud_demo10, " & _
+                    "ud_demo11, ud_demo12, ud_demo13, ud_demo14, acct_nbr, " & _
                     "guar_name, guar_address1, guar_address2, guar_city, guar_state, guar_zip, guar_country_id, guar_country_desc, " & _
                     "guar_county_desc, guar_ssn, guar_home_phone, guar_day_phone, guar_day_phone_ext, guar_dob, " & _
                     "guar_age, guar_email_address, emp_name, emp_address1, emp_address2, emp_city, emp_state, emp_zip, " & _
