@@ -192,7 +192,7 @@ Partial Module modRefunds
         With gacColumns(i) : .ColumnName = "Case Sts" : .ColumnWidth = 0 : .FilterColumn = "case_sts" : .SQLStatement = "15,87"
             ' Unlike Case Nbr there is no Else branch. When this branch is skipped, the filter
             ' stays at the FreeText default from the setup loop.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.PRAC_GALRANO, False) Then
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.PRAC_GALRANO, False)) Then
                 .FilterType = NGBuilderFilterTypes.Text
             End If
             .ColumnAlias = PROC_COL_ALIAS.ENC_CASE_STATUS : End With
@@ -525,7 +525,7 @@ Partial Module modRefunds
         With gacColumns(i) : .ColumnName = "Out Agency" : .ColumnWidth = 0 : .FilterColumn = "outsource_agency_desc"
             ' Same shape as Case Sts: Text only when the branch runs, otherwise the FreeText
             ' default from the setup loop.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.OUTSOURCE_AGENCY, False) Then
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.OUTSOURCE_AGENCY, False)) Then
                 .FilterType = NGBuilderFilterTypes.Text
             End If
             .SQLStatement = "62" : .ColumnAlias = PROC_COL_ALIAS.ENT_OUTSOURCE_AGENCY : End With
