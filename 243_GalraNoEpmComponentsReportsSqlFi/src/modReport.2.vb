@@ -152,10 +152,10 @@ Partial Module modReport
         ' The mask splits the eight digits into yyyy/mm/dd so CDate can read them in year, month,
         ' day order.
         dTempDate = VB6.Format(sDate, "####/##/##")
-        dTempDate = VB6.Format(DateAdd(DateInterval.Month, 1, CDate(dTempDate)), "mm/dd/yyyy")
-        ' CDate parses this mm/dd/yyyy text with the current culture, so a day-first culture reads
-        ' month and day swapped.
-        dTempDate = VB6.Format(DateAdd(DateInterval.Day, -1, CDate(dTempDate)), "mm/dd/yyyy")
+        dTempDate = VB6.Format(DateAdd(DateInterval.Month, 1, CDate(dTempDate)), "yyyy/mm/dd")
+        ' CDate parses this year-first text the same way whether the culture writes the day or
+        ' the month first.
+        dTempDate = VB6.Format(DateAdd(DateInterval.Day, -1, CDate(dTempDate)), "yyyy/mm/dd")
         dTempDate = VB6.Format(dTempDate, "yyyymmdd")
         MMGetReportMonthEnd = dTempDate
 
@@ -682,14 +682,15 @@ PROC_ERR:
 
         ' get Practice list
         Dim sPracticeList As String = LoadPractices()
+        If sPracticeList = Nothing Then GoTo PROC_EXIT
 
         With xcoTransTypeData
             .Init()
             .Trans = "select"
             .Table = "sliding_fee_adjustment_log"
             .Columns = "count(*)"
-            ' When LoadPractices finds no practice it returns Nothing, and the condition becomes
-            ' "in (  )" with nothing inside.
+            ' When LoadPractices finds no practice it returns Nothing, and the function returns
+            ' False before reaching this query.
             .Where = "where practice_id in ( " & sPracticeList & " )"
         End With
 
