@@ -2054,7 +2054,7 @@ Partial Friend Module modReport
 	Public Const mmRptColAliasRefRange As Short = 1300
 	Public Const mmRptColAliasExternalSystemName As Short = 1301
 	Public Const mmRptColAliasCodeSystem As Short = 1302
-	Public Const mmRptColAliasCode As Short = 1302
+	Public Const mmRptColAliasCode As Short = 2465
 	Public Const mmRptColAliasContractDescription As Short = 1303
 	Public Const mmRptColAliasContractId As Short = 1304
 	Public Const mmRptColAliasContractExceptionId As Short = 1305
@@ -3526,7 +3526,7 @@ Partial Friend Module modReport
 	Public Const mmRptColAliasUserDefinedPricing1 As Short = 2727
 	Public Const mmRptColAliasUserDefinedPricing2 As Short = 2728
 	Public Const mmRptColAliasRxIndicator As Short = 2729
-	Public Const mmRptColAliasZeroPmtRsnCodes As Short = 2730
+	Public Const mmRptColAliasZeroPmtRsnCodes As Short = 3270
 	''' <summary>
 	''' For approvers 1 to 5, AppDate n is 2729 + n and AppAge n is 2734 + n. So AppDate5 is 2734
 	''' and AppAge5 is 2739.
@@ -3642,7 +3642,7 @@ Partial Friend Module modReport
 	Public Const mmRptColAliasDiagCat As Short = 2826
 	Public Const mmRptColAliasMessageResult As Short = 2833
 	Public Const mmRptColAliasRecalSeverity As Short = 2834
-	Public Const mmRptColAliasPracticeName As Short = 2840
+	Public Const mmRptColAliasPracticeName As Short = 2827
 	Public Const mmRptColAliasBadDebtIndicator As Short = 2835
 	Public Const mmRptColAliasInProgressEncounterInd As Short = 2836
 	Public Const mmRptColAliasDoNotUsePaymentEntry As Short = 2837
@@ -3653,11 +3653,11 @@ Partial Friend Module modReport
 	Public Const mmRptColAliasClaimStatusLineItemChargeAmt As Short = 2842
 	Public Const mmRptColAliasClaimStatusLineItemPaymentAmt As Short = 2843
 	Public Const mmRptColAliasClaimStatusQuantity As Short = 2844
-	Public Const mmRptColAliasPregnancyIndicator As Short = 2841
-	Public Const mmRptColAliasPayerTPL2UInd As Short = 2842
-	Public Const mmRptColAliasPayerPropCasualtyInd As Short = 2843
-	Public Const mmRptColAliasDiagPregnancyIndicator As Short = 2844
-	Public Const mmRptColAliasADA2012Box2PreAuthNo As Short = 2844
+	Public Const mmRptColAliasPregnancyIndicator As Short = 2828
+	Public Const mmRptColAliasPayerTPL2UInd As Short = 2829
+	Public Const mmRptColAliasPayerPropCasualtyInd As Short = 2830
+	Public Const mmRptColAliasDiagPregnancyIndicator As Short = 2831
+	Public Const mmRptColAliasADA2012Box2PreAuthNo As Short = 2832
 	Public Const mmRptColAliasADA2012Box20PatAdd As Short = 2845
 	Public Const mmRptColAliasADA2012Box29aDiagPtr As Short = 2846
 	Public Const mmRptColAliasADA2012Box29bQty As Short = 2847
