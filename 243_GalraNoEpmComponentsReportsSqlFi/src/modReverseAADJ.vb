@@ -571,8 +571,8 @@ Module modReverseAADJ
                 "uds_consent_to_treat_date = per.uds_consent_to_treat_date~ " & _
                 "community_code_id = per.community_code_id~ " & _
                 "primary_dental_prov_id = per.primary_dental_prov_id~  " & _
-                "Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " & _
-                "~ patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END  " & " "
+                "Patient_age_in_months  =" & IIf(gcODBC.DBMS = DBMSList.Oracle, "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END") & " " & _
+                "~ patient_age_in_months_on_dos=" & IIf(gcODBC.DBMS = DBMSList.Oracle, "FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END") & "  " & " "
 
         ' Person and patient are joined on the row's practice_id as well as person_id. A row whose
         ' person has no patient record in that practice keeps a null name, address, birth date and
@@ -599,12 +599,7 @@ Module modReverseAADJ
                 "guar_country_id = per.country_id~ " & _
                 "guar_sex = per.sex~ " & _
                 "guar_phone = per.home_phone~ " & _
-                "guar_day_phone = per.day_phone~ " & _
-                "patient_age_unformatted = " & IIf(gcODBC.DBMS = DBMSList.Oracle, "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, getdate()) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END") & "~ " & _
-               "patient_age_dos_unformatted = " & _
-               IIf(gcODBC.DBMS = DBMSList.Oracle, "TO_CHAR(FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, begin_date_of_service) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(begin_date_of_service)*100 + DAY(begin_date_of_service)) ) THEN 1 ELSE 0 END") & " "
-        sCmd = sCmd & "~Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " & _
-                "~ patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, begin_date_of_service) - CASE WHEN (DAY(per.date_of_birth) > DAY(begin_date_of_service)) THEN 1 ElSE 0 END   "
+                "guar_day_phone = per.day_phone "
 
         sCmd = sCmd & "FROM person per "
         sCmd = sCmd & "WHERE " & sTempTable1 & ".guar_id = per.person_id and guar_type = 'P'"
@@ -1158,24 +1153,24 @@ Module modReverseAADJ
         sCmd = "UPDATE " & sTempTable1 & " SET " & sTempTable1 & ".ud_demo11 = ml.mstr_list_item_desc "
         sCmd = sCmd & "FROM mstr_lists ml, practice p "
         sCmd = sCmd & "WHERE " & sTempTable1 & ".ud_demo11_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo11' and " & sTempTable1 & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(77).Sql = sCmd
+        gacTransTS(77).Sql = gcODBC.OracleUpdateStatementConversion(sCmd, "~")
 
 
         sCmd = "UPDATE " & sTempTable1 & " SET " & sTempTable1 & ".ud_demo12 = ml.mstr_list_item_desc "
         sCmd = sCmd & "FROM mstr_lists ml, practice p "
         sCmd = sCmd & "WHERE " & sTempTable1 & ".ud_demo12_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo12' and " & sTempTable1 & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(78).Sql = sCmd
+        gacTransTS(78).Sql = gcODBC.OracleUpdateStatementConversion(sCmd, "~")
 
 
         sCmd = "UPDATE " & sTempTable1 & " SET " & sTempTable1 & ".ud_demo13 = ml.mstr_list_item_desc "
         sCmd = sCmd & "FROM mstr_lists ml, practice p "
         sCmd = sCmd & "WHERE " & sTempTable1 & ".ud_demo13_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo13' and " & sTempTable1 & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(79).Sql = sCmd
+        gacTransTS(79).Sql = gcODBC.OracleUpdateStatementConversion(sCmd, "~")
 
         sCmd = "UPDATE " & sTempTable1 & " SET " & sTempTable1 & ".ud_demo14 = ml.mstr_list_item_desc "
         sCmd = sCmd & "FROM mstr_lists ml, practice p "
         sCmd = sCmd & "WHERE " & sTempTable1 & ".ud_demo14_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo14' and " & sTempTable1 & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(80).Sql = sCmd
+        gacTransTS(80).Sql = gcODBC.OracleUpdateStatementConversion(sCmd, "~")
 
 
         ' The select reads only the temp table, aliased f. Each entry here matches a FilterColumn
@@ -3166,7 +3161,7 @@ Module modReverseAADJ
             .ColumnWidth = IIf(CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UDS_LABELS_ARE_CHANGED, False)), 0, CShort(-1))
             .FilterColumn = "uds_descendancy_desc"
             .ColumnAlign = ColumnAlignLeft
-            .SQLStatement = CStr(106)
+            .SQLStatement = CStr(71)
             .ColumnAlias = CustomEnumColumnAliases.UDSDescendancy
         End With
         lCol = lCol + 1
@@ -3177,7 +3172,7 @@ Module modReverseAADJ
             .ColumnWidth = IIf(CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UDS_LABELS_ARE_CHANGED, False)), 0, CShort(-1))
             .FilterColumn = "uds_ihs_elig_status_desc"
             .ColumnAlign = ColumnAlignLeft
-            .SQLStatement = CStr(107)
+            .SQLStatement = CStr(72)
             .ColumnAlias = CustomEnumColumnAliases.UDSIHSEligStatus
         End With
         lCol = lCol + 1
@@ -3188,7 +3183,7 @@ Module modReverseAADJ
             .ColumnWidth = IIf(CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UDS_LABELS_ARE_CHANGED, False)), 0, CShort(-1))
             .FilterColumn = "uds_tribal_class_desc"
             .ColumnAlign = ColumnAlignLeft
-            .SQLStatement = CStr(108)
+            .SQLStatement = CStr(73)
             .ColumnAlias = CustomEnumColumnAliases.UDSTribalClass
         End With
         lCol = lCol + 1
@@ -3201,7 +3196,7 @@ Module modReverseAADJ
             .ColumnWidth = 0
             .ColumnAlign = ColumnAlignLeft
             .FilterColumn = "community_code_desc"
-            .SQLStatement = CStr(109)
+            .SQLStatement = CStr(74)
             .ColumnAlias = CustomEnumColumnAliases.UDSCommunityCode
         End With
 
@@ -3237,7 +3232,7 @@ Module modReverseAADJ
             .ColumnWidth = IIf(CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UDS_LABELS_ARE_CHANGED, False)), 0, CShort(-1))
             .FilterColumn = "enc_homeless_status_desc"
             .ColumnAlign = ColumnAlignLeft
-            .SQLStatement = "15,110"
+            .SQLStatement = "15,75"
             .ColumnAlias = CustomEnumColumnAliases.EncHomelessStatusCode
         End With
         lCol = lCol + 1
@@ -3248,7 +3243,7 @@ Module modReverseAADJ
             .ColumnWidth = IIf(CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UDS_LABELS_ARE_CHANGED, False)), 0, CShort(-1))
             .FilterColumn = "primary_dental_prov_name"
             .ColumnAlign = ColumnAlignLeft
-            .SQLStatement = CStr(111)
+            .SQLStatement = CStr(76)
             .ColumnAlias = CustomEnumColumnAliases.UDSPrimaryDentalProvName
         End With
         lCol = lCol + 1
