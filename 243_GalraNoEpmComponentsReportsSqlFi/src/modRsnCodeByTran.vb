@@ -684,8 +684,8 @@ Module modRsnCodeByTran
            "uds_consent_to_treat_date = per.uds_consent_to_treat_date~ " &
            "community_code_id = per.community_code_id~ " &
            "primary_dental_prov_id = per.primary_dental_prov_id~  " &
-           "Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " &
-           "~ patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, enc_date) - CASE WHEN (DAY(per.date_of_birth) > DAY(enc_date)) THEN 1 ElSE 0 END  " &
+           "Patient_age_in_months  =" & IIf(gcODBC.DBMS = DBMSList.ORACLE, "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END") & " " &
+           "~ patient_age_in_months_on_dos=" & IIf(gcODBC.DBMS = DBMSList.ORACLE, "FLOOR(MONTHS_BETWEEN(enc_date,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, enc_date) - CASE WHEN (DAY(per.date_of_birth) > DAY(enc_date)) THEN 1 ElSE 0 END") & "  " &
            " "
         sSQL = sSQL & "FROM person per, patient pat "
         sSQL = sSQL & "WHERE " & lsAcctDesc & ".person_id = per.person_id and " &
@@ -829,8 +829,8 @@ Module modRsnCodeByTran
            "person_nbr = per.person_nbr~ " &
            "patient_age_unformatted = " & IIf(gcODBC.DBMS = DBMSList.ORACLE, "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, getdate()) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END") & "~ " &
            "patient_age_dos_unformatted = " & IIf(gcODBC.DBMS = DBMSList.ORACLE, "TO_CHAR(FLOOR(MONTHS_BETWEEN(enc_date,to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, enc_date) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(enc_date)*100 + DAY(enc_date)) ) THEN 1 ELSE 0 END") & " " & _
-                 "~Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " & _
-                 "~ patient_age_in_months_on_dos=DATEDIFF(MM, per.date_of_birth, enc_date) - CASE WHEN (DAY(per.date_of_birth) > DAY(enc_date)) THEN 1 ElSE 0 END  " & _
+                 "~Patient_age_in_months  =" & IIf(gcODBC.DBMS = DBMSList.ORACLE, "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END") & " " & _
+                 "~ patient_age_in_months_on_dos=" & IIf(gcODBC.DBMS = DBMSList.ORACLE, "FLOOR(MONTHS_BETWEEN(enc_date,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, enc_date) - CASE WHEN (DAY(per.date_of_birth) > DAY(enc_date)) THEN 1 ElSE 0 END") & "  " & _
                  " "
         sSQL = sSQL & "FROM accounts ac, person per "
         sSQL = sSQL & "WHERE " & lsAcctDesc & ".source_type in ('A','B') and " &
@@ -1378,9 +1378,8 @@ Module modRsnCodeByTran
                      "and mstr_list_type = 'ud_demo11' " &
                      "and " & lsAcctDesc & ".practice_id = p.practice_id " &
                      "and p.enterprise_id = ml.enterprise_id "
-        ' Statements 83 to 86 are stored as written, without OracleUpdateStatementConversion.
-        ' They take the enterprise from each row's practice.
-        gacTransTS(83).Sql = sSQL
+        ' Statements 83 to 86 take the enterprise from each row's practice.
+        gacTransTS(83).Sql = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
 
         sSQL = "UPDATE " & lsAcctDesc & " SET " & lsAcctDesc & ".ud_demo12 = ml.mstr_list_item_desc "
         sSQL = sSQL & "FROM mstr_lists ml, practice p "
@@ -1388,7 +1387,7 @@ Module modRsnCodeByTran
                      "and mstr_list_type = 'ud_demo12' " &
                      "and " & lsAcctDesc & ".practice_id = p.practice_id " &
                      "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(84).Sql = sSQL
+        gacTransTS(84).Sql = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
 
         sSQL = "UPDATE " & lsAcctDesc & " SET " & lsAcctDesc & ".ud_demo13 = ml.mstr_list_item_desc "
         sSQL = sSQL & "FROM mstr_lists ml, practice p "
@@ -1396,7 +1395,7 @@ Module modRsnCodeByTran
                      "and mstr_list_type = 'ud_demo13' " &
                      "and " & lsAcctDesc & ".practice_id = p.practice_id " &
                      "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(85).Sql = sSQL
+        gacTransTS(85).Sql = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
 
         sSQL = "UPDATE " & lsAcctDesc & " SET " & lsAcctDesc & ".ud_demo14 = ml.mstr_list_item_desc "
         sSQL = sSQL & "FROM mstr_lists ml, practice p "
@@ -1404,7 +1403,7 @@ Module modRsnCodeByTran
                      "and mstr_list_type = 'ud_demo14' " &
                      "and " & lsAcctDesc & ".practice_id = p.practice_id " &
                      "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(86).Sql = sSQL
+        gacTransTS(86).Sql = gcODBC.OracleUpdateStatementConversion(sSQL, "~")
 
         sSQL = "UPDATE " & lsAcctDesc & " " &
                  "SET  agency_description = (select a.description FROM agency_mstr a WHERE  " & lsAcctDesc & ".agency_id = a.agency_id)"
@@ -1843,7 +1842,7 @@ Module modRsnCodeByTran
                                     "pat_prov_name_9, pat_prov_name_10, pat_prov_name_11, " &
                                     "pat_prov_name_12, marketing_desc, " &
                                     "marketing_plan_desc, mrkt_comments, mrkt_details, " &
-                                    ", reason_code_subgrp1_desc, reason_code_subgrp2_desc, "
+                                    "reason_code_subgrp1_desc, reason_code_subgrp2_desc, "
             .Columns = .Columns & "uds_homeless_status_desc, " &
                                     "uds_migrant_worker_status_desc, uds_language_barrier_desc, " &
                                     "uds_primary_med_coverage_desc, race_desc, ethnicity_desc, " &
@@ -2021,7 +2020,7 @@ Module modRsnCodeByTran
             .FilterColumn = "source_type_desc"
             .SQLStatement = "24"
             .ColumnAlias = 93
-            .FilterType = MITAREXReportColumns.DT_NUMBER_FILTER
+            .FilterType = MITAREXReportColumns.DT_STRING_FILTER
         End With
         j += 1
         With gacColumns(j)
@@ -2338,7 +2337,7 @@ Module modRsnCodeByTran
             .ColumnName = "Col Agency"
             .ColumnWidth = 0
             .FilterColumn = "agency_description" 'Should be collection agency_desc
-            .SQLStatement = "62"
+            .SQLStatement = "87"
             .ColumnAlias = 282
         End With
         j += 1
