@@ -460,7 +460,7 @@ Module modSlidingFeeBatchProcess
         With gacColumns(14)
             .ColumnName = "Contact Ph"
             .ColumnWidth = 0
-            .FilterColumn = "contact_phone, contact_extension"
+            .FilterColumn = "contact_phone, contact_phone_ext"
             .FormatCol = 12
             .ColumnAlias = 886
         End With
