@@ -693,7 +693,7 @@ Partial Module modTranSumPrimPayer
             .ColumnName = "Diag Sub2 Grp 1"
             .ColumnWidth = 0
             .FilterColumn = "diagnosis_subgroup2"
-            .SQLStatement = "58,134"
+            .SQLStatement = "58,135"
             .ColumnAlias = 2825
             .ColumnGroupByName = "fin.diagnosis_subgroup2_id"
             .ColumnDetailGroupByName = "icd9cm_code_id~diagnosis_subgroup2_id"
@@ -774,7 +774,7 @@ Partial Module modTranSumPrimPayer
             .SQLStatement = "61,138"
             .ColumnAlias = 2935
             .ColumnGroupByName = "fin.diagnosis_subgroup2_id_4"
-            .ColumnDetailGroupByName = "icd9cm_code_id_4~diagnosis_subgroup1_id_4"
+            .ColumnDetailGroupByName = "icd9cm_code_id_4~diagnosis_subgroup2_id_4"
             .FilterType = 1
             .ColumnTempTblType = 105
         End With
@@ -1322,7 +1322,7 @@ Partial Module modTranSumPrimPayer
             ' FilterType changes to 1 only when this practice preference is off. When it is on,
             ' the column keeps the 6 given to every slot in the initial loop. The If sits inside
             ' the With, so .FilterType still refers to this column.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.SHOW_PRACT_OUTSOURCE_AGENCY, False) Then .FilterType = 1
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.SHOW_PRACT_OUTSOURCE_AGENCY, False)) Then .FilterType = 1
             .ColumnGroupByName = "outsource_agency_id"
             .ColumnAlias = 180
             .SQLStatement = "103"
