@@ -757,9 +757,9 @@ Module modUnDupedPatients
                 "guar_day_phone = per.day_phone~ " &
                 "guar_day_phone_ext = per.day_phone_ext~ " &
                 "patient_age_unformatted = " &
-                IIf(gcODBC.DBMS = DBMSList.os400, "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, getdate()) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END") &
+                IIf(gcODBC.DBMS = DBMSList.os400, "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(" & strCH & ".date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, " & strCH & ".date_of_birth, getdate()) - CASE WHEN( (MONTH(" & strCH & ".date_of_birth)*100 + DAY(" & strCH & ".date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END") &
                 "~ patient_age_dos_unformatted = " &
-                IIf(gcODBC.DBMS = DBMSList.os400, "TO_CHAR(FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(per.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, per.date_of_birth, begin_date_of_service) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(begin_date_of_service)*100 + DAY(begin_date_of_service)) ) THEN 1 ELSE 0 END") &
+                IIf(gcODBC.DBMS = DBMSList.os400, "TO_CHAR(FLOOR(MONTHS_BETWEEN(to_date(begin_date_of_service,'yyyymmdd'),to_date(" & strCH & ".date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, " & strCH & ".date_of_birth, begin_date_of_service) - CASE WHEN( (MONTH(" & strCH & ".date_of_birth)*100 + DAY(" & strCH & ".date_of_birth)) > (MONTH(begin_date_of_service)*100 + DAY(begin_date_of_service)) ) THEN 1 ELSE 0 END") &
                 " "
 
         ' Only guarantors whose guar_id is a person_id are changed. Guarantors that are
@@ -1209,7 +1209,7 @@ Module modUnDupedPatients
                     "WHERE " & strCH & ".ud_demo11_id = ml.mstr_list_item_id and " &
                     "mstr_list_type = 'ud_demo11' and " &
                     strCH & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(80).Sql = strBD
+        gacTransTS(80).Sql = gcODBC.OracleUpdateStatementConversion(strBD, "~")
 
         strBD = "UPDATE " & strCH & " " &
                     "SET " & strCH & ".ud_demo12 = ml.mstr_list_item_desc " &
@@ -1217,7 +1217,7 @@ Module modUnDupedPatients
                     "WHERE " & strCH & ".ud_demo12_id = ml.mstr_list_item_id and " &
                     "mstr_list_type = 'ud_demo12' and " &
                     strCH & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(81).Sql = strBD
+        gacTransTS(81).Sql = gcODBC.OracleUpdateStatementConversion(strBD, "~")
 
         strBD = "UPDATE " & strCH & " " &
                     "SET " & strCH & ".ud_demo13 = ml.mstr_list_item_desc " &
@@ -1225,7 +1225,7 @@ Module modUnDupedPatients
                     "WHERE " & strCH & ".ud_demo13_id = ml.mstr_list_item_id and " &
                     "mstr_list_type = 'ud_demo13' and " &
                     strCH & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(82).Sql = strBD
+        gacTransTS(82).Sql = gcODBC.OracleUpdateStatementConversion(strBD, "~")
 
         strBD = "UPDATE " & strCH & " " &
                     "SET " & strCH & ".ud_demo14 = ml.mstr_list_item_desc " &
@@ -1233,7 +1233,7 @@ Module modUnDupedPatients
                     "WHERE " & strCH & ".ud_demo14_id = ml.mstr_list_item_id and " &
                     "mstr_list_type = 'ud_demo14' and " &
                     strCH & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(83).Sql = strBD
+        gacTransTS(83).Sql = gcODBC.OracleUpdateStatementConversion(strBD, "~")
 
         ' The filter array is cleared and rebuilt each time. Its size depends on the case
         ' management preference: 17 filters without it and 19 with the two case filters.
@@ -1331,7 +1331,7 @@ Module modUnDupedPatients
 
             .TabType = CStr(7)
             .SQLStatement = 2
-            .TempTableSQL = "AND p.financial_class = " & strFC & ".fin_class_id"
+            .TempTableSQL = "AND py.financial_class = " & strFC & ".fin_class_id"
             .IncludeFilter = True
         End With
 
@@ -1488,7 +1488,7 @@ Module modUnDupedPatients
                         "f.name, f.person_nbr, f.address_line_1, f.address_line_2, f.city, f.state, f.zip, f.country_id, f.county_desc, " &
                         "sex_desc, date_of_birth, patient_age_unformatted, patient_age_dos_unformatted, med_rec_nbr, ssn, " &
                         "patient_type_desc, guar_name, guar_person_nbr, guar_address_line_1, guar_address_line_2, guar_city, " &
-                        "guar_state, guar_zip, guar_country_id, guar_home_phone, guar_day_phone, guar_patient_relation, case_num, case_desc, case_sts, " &
+                        "guar_state, guar_zip, guar_country_id, guar_home_phone, guar_day_phone, patient_guar_relation, case_num, case_desc, case_sts, " &
                         "case_emp_name, "
             .Columns = .Columns & "payer_name, precert_nbr, payer_subgrouping1_desc, payer_subgrouping2_desc, financial_class_desc, primary_phys_name, attend_phys_name, provider_subgrp1_desc, provider_subgrp2_desc, " &
                         "admit_provider_name, consult1_provider_name, consult2_provider_name, refer_provider_name, " &
