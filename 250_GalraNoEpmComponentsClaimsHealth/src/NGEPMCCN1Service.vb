@@ -117,6 +117,8 @@ Public Class NGEPMCCN1Service
                     Return "02"
                 Case NGEPMCCN1Segments.CN1ServiceContractTypeCode.mmCN1ServiceContractTypeCodeVariablePerDem
                     Return "03"
+                Case NGEPMCCN1Segments.CN1ServiceContractTypeCode.mmCN1ServiceContractTypeCodeDiagnois
+                    Return "01"
                 Case Else
                     Return "09"
             End Select
