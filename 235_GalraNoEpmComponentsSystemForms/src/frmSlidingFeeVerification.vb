@@ -48,6 +48,8 @@ Friend Class frmSlidingFeeVerification
     Private mbDirty As Boolean
     Private miReturnCode As Short
     Private mbForceUnload As Boolean
+    Private mbSqlFailed As Boolean
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
     ''' <summary>
     ''' Empty for a new record. When set, it keys UPDATE, SELECT and Who/When, and excludes this row
     ''' from the overlap check.
@@ -221,7 +223,9 @@ Friend Class frmSlidingFeeVerification
             End If
 
             'Database Activity
+            mbSqlFailed = False
             SQL(sActivity)
+            If mbSqlFailed Then Exit Sub
             miReturnCode = 3011
             ' Cleared before Close so that FormClosing does not ask to save again.
             Dirty = False
@@ -381,6 +385,7 @@ SQL_Exit:
 
 SQL_Error:
 
+        mbSqlFailed = True
         mcMisc.MMErrorMsg(Err, TypeName(Me), "SQL")
         GoTo SQL_Exit
     End Sub
@@ -437,7 +442,9 @@ SQL_Error:
         Call MITAREXImages.SetupCommandButton(cmdMenu, "Menu")
 
         ' Requires imgCoach to hold a Bitmap after SetupImage.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgCoach.Image, System.Drawing.Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgCoach.Image, System.Drawing.Bitmap).GetHicon()
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
         Me.Text = "Sliding Fee Verification"
 
