@@ -20,6 +20,8 @@ Friend Class frmCopay
     Dim mbDirty As Boolean
     Dim mbSpecDirtyFlag As Boolean
     Dim mbLoading As Boolean
+    Dim mbSqlFailed As Boolean
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
 #Region "Form Events Procedures"
 
@@ -170,6 +172,7 @@ Friend Class frmCopay
                 cmdCancel_Click(cmdCancel, New System.EventArgs())
             Else
                 Cursor.Current = Cursors.WaitCursor
+                mbSqlFailed = False
 
                 Select Case meMode
 
@@ -193,6 +196,10 @@ Friend Class frmCopay
                         SQL("UPDATE PAYER")
 
                 End Select
+                If mbSqlFailed Then
+                    Cursor.Current = Cursors.Default
+                    Exit Sub
+                End If
                 miReturn = 3011
                 mbDirty = False
 
@@ -241,13 +248,17 @@ Friend Class frmCopay
                     imgImage.Visible = False
                     ' The picture's image must be a Bitmap, or the cast throws. The icon is taken
                     ' from whichever picture this mode shows.
-                    Me.Icon = System.Drawing.Icon.FromHandle(DirectCast(imgBCBS.Image, System.Drawing.Bitmap).GetHicon())
+                    Dim hIcon As IntPtr = DirectCast(imgBCBS.Image, System.Drawing.Bitmap).GetHicon()
+                    Me.Icon = DirectCast(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+                    DestroyIcon(hIcon)
 
                 Case SystemFormsCoPayMode.ngSysFormNewPayerCoPay, SystemFormsCoPayMode.ngSysFormOpenPayerCoPay
                     Images.MITAREXImages.SetupImage(imgImage, "MFPAYERS")
                     imgBCBS.Visible = False
                     imgImage.Visible = True
-                    Me.Icon = System.Drawing.Icon.FromHandle(DirectCast(imgImage.Image, System.Drawing.Bitmap).GetHicon())
+                    Dim hIcon As IntPtr = DirectCast(imgImage.Image, System.Drawing.Bitmap).GetHicon()
+                    Me.Icon = DirectCast(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+                    DestroyIcon(hIcon)
 
             End Select
 
@@ -832,6 +843,7 @@ ExitProc:
         ' log the error
 SQLError:
 
+        mbSqlFailed = True
         mcMisc.MMErrorMsg(Err, TypeName(Me), "SQL")
         GoTo ExitProc
 
