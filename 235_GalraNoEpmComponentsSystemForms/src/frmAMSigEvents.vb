@@ -33,6 +33,7 @@ Partial Friend Class frmAMSigEvents
     Private maiSigEventSourceType() As Short
     Dim meMode As SystemFormsSigEventMode
     Private mbDirty As Boolean
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 #End Region
 
 #Region "Public Properties"
@@ -455,7 +456,9 @@ EventErr:
         MITAREXImages.SetupCommandButton(cmdOK, "")
         ' The form icon is made from the image loaded by SetupImage, so that call has to come
         ' first.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgForm.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgForm.Image, System.Drawing.Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
         With mnuPopup
             ' Add TAGS to this section
