@@ -97,6 +97,30 @@ Public Class PreferencesTests
         End Using
     End Sub
 
+    ' A user with no preference row yet: the first OK inserts it with the default mail choice and the diagnosis
+    ' category flag.
+    <Fact>
+    Public Sub AFirstSaveStoresTheMailDefaultAndTheDiagnosisCategoryFlag()
+        Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
+            s.Exec("DELETE FROM epm_user_pref WHERE user_id = @p0", UserId)
+            s.Open()
+            Dim eventError As Exception = Nothing
+            Try
+                Dim messages = Open(NewPreferences(s, PreferenceMode.ngUserPreferences),
+                                    Sub(form)
+                                        CType(Member(form, "_optDefaultMail_1"), RadioButton).Checked = True
+                                        CType(Member(form, "chkDiagCategory"), CheckBox).CheckState = CheckState.Checked
+                                        CType(Member(form, "cmdOK"), Button).PerformClick()
+                                    End Sub, eventError)
+                Assert.Empty(messages)
+                Assert.Null(eventError)
+                Assert.Equal("Y/Y", s.Value("SELECT mail_default_outlook_ind || '/' || def_dx_category_ind FROM epm_user_pref WHERE user_id = @p0", UserId))
+            Finally
+                s.Exec("DELETE FROM epm_user_pref WHERE user_id = @p0", UserId)
+            End Try
+        End Using
+    End Sub
+
     ' The user's appointment preferences are read into the screen and a change is saved to them.
     <Fact>
     Public Sub AppointmentPreferencesAreReadAndAChangeIsSaved()
