@@ -73,6 +73,26 @@ Public Class SystemFormsTests
         Assert.Equal({"Find:balance", "Close"}, events)
     End Sub
 
+    ' Find in a report closed with Esc opens again on the next Go.
+    <Fact>
+    Public Sub FindInReportOpensAgainAfterEsc()
+        Dim oForms = NewSystemForms(ModeFindReport)
+        Dim reopened As Boolean = False
+        UiDriver.Run(Function()
+                         Using report As New Form()
+                             report.Show()
+                             oForms.Go()
+                             oForms.OnEscClicked()
+                             oForms.Go()
+                             reopened = Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Name = "frmFindReport")
+                             If reopened Then oForms.OnEscClicked()
+                         End Using
+                         Return True
+                     End Function,
+                     Sub(form) form.Close())
+        Assert.True(reopened)
+    End Sub
+
     Private Const UserId As Integer = 94402
     Private Const PracticeId As String = "9442"
     Private Const EnterpriseId As String = "94402"
@@ -205,6 +225,21 @@ Public Class SystemFormsTests
             Finally
                 s.Exec("DELETE FROM account_notes WHERE practice_id = @p0", PracticeId)
             End Try
+        End Using
+    End Sub
+
+    ' The history of a significant event with no before or after value shows the event's message as the note.
+    <Fact>
+    Public Sub HistoryOfAnEventWithoutValuesShowsItsMessage()
+        Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
+            s.Open()
+            Dim oForms = NewSystemForms(s, 16)
+            oForms.NoteMode = SystemFormsNoteMode.ngSysFormHistory
+            oForms.SigEvent = "Patient chart printed|||Epm Tester|01/02/2026 10:00 AM"
+            Dim note As String = Nothing
+            Dim messages = Open(oForms, Sub(form) note = CType(Member(form, "txtNoteEntry"), TextBox).Text)
+            Assert.Empty(messages)
+            Assert.Equal("Patient chart printed", note)
         End Using
     End Sub
 
