@@ -195,6 +195,25 @@ Public Class PracticePrefsTests
         End Using
     End Sub
 
+    ' Text typed into the card processor combo while no processor is picked raises its Change: the screen takes it.
+    <Fact>
+    Public Sub TextTypedIntoTheProcessorComboWithNoPickIsTaken()
+        Using s = NewSession()
+            s.Open()
+            Dim failure As Exception = Nothing
+            Try
+                Open(s, Sub(form)
+                            ShowPage(form, 9)
+                            CType(Member(form, "cboProcessor"), Control).Text = "Processor"
+                            CType(Member(form, "cmdCancel"), Button).PerformClick()
+                        End Sub, failure)
+                Assert.Null(failure)
+            Finally
+                Clean(s)
+            End Try
+        End Using
+    End Sub
+
     ' An invalid NPI on the general page: OK gives the form's own message and saves nothing.
     <Fact>
     Public Sub AnInvalidNpiIsRefusedAndNothingIsSaved()
