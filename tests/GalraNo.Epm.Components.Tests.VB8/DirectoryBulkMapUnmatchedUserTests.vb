@@ -51,4 +51,37 @@ Partial Public Class DirectoryLinkTests
         End Using
     End Sub
 
+    ' The only account whose name starts with the session user's login (epm96105) is epm96105a, another person's: the
+    ' user is listed without an account.
+    <Fact>
+    Public Sub BulkMapDoesNotPairAUserWithAnAccountThatOnlyStartsWithItsLogin()
+        Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
+            File.WriteAllLines(Path.Combine(Environment.GetEnvironmentVariable("WINDIR"), "ActiveDirectory.txt"), {Domain & vbTab & "user" & vbTab & "epm96105a" & vbTab & "Pass-61"})
+            s.Open()
+            Try
+                Dim oForms As New MITAREXSystemForms(s.Misc, s.Db, s.Security, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(), New GalraNo.Epm.Components.EventSettings.MITAREXEventSettings(s.Misc, s.Db), Nothing)
+                oForms.DisplayForm = oForms.ModeLDAPSetup
+                oForms.Mode = 1
+                Dim listed As String() = Nothing
+                Dim messages = Run(oForms, New Dictionary(Of String, Action(Of Form)) From {
+                    {"frmLDAPSetup", Sub(form)
+                                         UiDriver.Find(Of ComboBox)(form, "cmbDomain").Text = Domain
+                                         UiDriver.Find(Of ComboBox)(form, "cboEnterprise").SelectedItem = "Enterprise " & EnterpriseId
+                                         UiDriver.Find(Of ComboBox)(form, "cboPractice").SelectedItem = "Practice " & PracticeId
+                                         UiDriver.Find(Of ComboBox)(form, "cboCriteria").SelectedIndex = 0
+                                         UiDriver.Find(Of Button)(form, "cmdUserMapping").PerformClick()
+                                         form.Close()
+                                     End Sub},
+                    {"frmLDAPBulkMap", Sub(form)
+                                           listed = Rows(UiDriver.Find(Of Control)(form, "lstLDAPObjects"), 1, 14)
+                                           form.Close()
+                                       End Sub}})
+                Assert.Empty(messages)
+                Assert.Equal("96105|epm96105|Epm|Tester" & New String("|"c, 10), listed.Single(Function(r) r.StartsWith("96105|")))
+            Finally
+                File.Delete(Path.Combine(Environment.GetEnvironmentVariable("WINDIR"), "ActiveDirectory.txt"))
+            End Try
+        End Using
+    End Sub
+
 End Class
