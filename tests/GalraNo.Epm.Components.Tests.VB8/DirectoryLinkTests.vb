@@ -154,4 +154,31 @@ Public Class DirectoryLinkTests
         End Using
     End Sub
 
+    ' A proxy account that has expired (its password never expires) is refused on save, and no proxy row is stored.
+    <Fact>
+    Public Sub SetupRefusesAnExpiredProxyAccount()
+        Using s As New EpmSession(UserId, PracticeId, EnterpriseId)
+            File.WriteAllLines(Path.Combine(Environment.GetEnvironmentVariable("WINDIR"), "ActiveDirectory.txt"), {Domain & vbTab & "user" & vbTab & "proxy61" & vbTab & "Pass-61" & vbTab & "" & vbTab & "passwordneverexpires;expires=2020-01-01"})
+            s.Open()
+            Try
+                Dim oForms As New MITAREXSystemForms(s.Misc, s.Db, s.Security, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook(), New GalraNo.Epm.Components.EventSettings.MITAREXEventSettings(s.Misc, s.Db), Nothing)
+                oForms.DisplayForm = oForms.ModeLDAPSetup
+                oForms.Mode = 1
+                Dim messages = Run(oForms, New Dictionary(Of String, Action(Of Form)) From {{"frmLDAPSetup", Sub(form)
+                    UiDriver.Find(Of ComboBox)(form, "cmbDomain").Text = Domain
+                    UiDriver.Find(Of Button)(form, "cmdEdit").PerformClick()
+                    UiDriver.Find(Of TextBox)(form, "txtUsername").Text = "proxy61"
+                    UiDriver.Find(Of TextBox)(form, "txtPassword").Text = "Pass-61"
+                    UiDriver.Find(Of Button)(form, "cmdSave").PerformClick()
+                    form.Close()
+                End Sub}})
+                Assert.Equal({"The account has expired." & Environment.NewLine}, messages)
+                Assert.Equal(0L, CLng(s.Value("SELECT count(*) FROM user_mstr WHERE ldap_domain = @p0 AND user_id < -999", Domain)))
+            Finally
+                File.Delete(Path.Combine(Environment.GetEnvironmentVariable("WINDIR"), "ActiveDirectory.txt"))
+                s.Exec("DELETE FROM user_mstr WHERE ldap_domain = @p0 AND user_id < -999", Domain)
+            End Try
+        End Using
+    End Sub
+
 End Class
