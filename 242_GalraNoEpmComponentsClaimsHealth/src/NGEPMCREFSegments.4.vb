@@ -101,9 +101,7 @@ Public Class NGEPMCREFSvcProvSecID
                 Case "G2" : Me.IDQual = NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualProvCommNbr
                 Case "G5" : Me.IDQual = NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualProvSiteNbr
                 Case "LU" : Me.IDQual = NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualLocationNbr
-                ' SY maps to the same value as LU, so a segment read with SY is written back
-                ' as LU.
-                Case "SY" : Me.IDQual = NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualLocationNbr
+                Case "SY" : Me.IDQual = NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualSSNNbr
                 Case "TJ" : Me.IDQual = NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualFedTaxNbr
                 Case "U3" : Me.IDQual = NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualUSINNbr
                 Case "X5" : Me.IDQual = NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualStateIndAccProvNbr
@@ -132,6 +130,7 @@ Public Class NGEPMCREFSvcProvSecID
                 Case NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualProvCommNbr : Return "G2"
                 Case NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualProvSiteNbr : Return "G5"
                 Case NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualLocationNbr : Return "LU"
+                Case NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualSSNNbr : Return "SY"
                 Case NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualFedTaxNbr : Return "TJ"
                 Case NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualUSINNbr : Return "U3"
                 Case NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualStateIndAccProvNbr : Return "X5"
