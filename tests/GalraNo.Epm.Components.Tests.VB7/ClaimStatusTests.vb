@@ -129,9 +129,9 @@ Public Class ClaimStatusTests
     ''' The import as the claims screen starts it: the user names the 277 file, sets Display Only as given and presses
     ''' OK; the messages the import shows are closed. Returns the playbook calls (the report requests).
     ''' </summary>
-    Private Function Import(ByVal bDisplayOnly As Boolean) As List(Of Integer)
+    Private Function Import(ByVal bDisplayOnly As Boolean, Optional ByVal s277 As String = Sample277) As List(Of Integer)
         Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "c227_" & Guid.NewGuid().ToString("N") & ".277")
-        IO.File.WriteAllText(sFile, Sample277)
+        IO.File.WriteAllText(sFile, s277)
         Dim oPlaybook As New GalraNo.Epm.Components.Playbook.MITAREXPlayBook()
         Dim oReceiver As New ReportReceiver()
         oPlaybook.MMForms = New List(Of Object) From {oReceiver}
@@ -189,6 +189,33 @@ Public Class ClaimStatusTests
         Assert.Equal(New Integer() {CInt(GalraNo.Epm.Components.Playbook.QBCalls.mmWRRptClaimStatus)}, calls.ToArray())
         Assert.Empty(Rows("SELECT cs_id FROM claim_status WHERE transaction_id = @p0", TransactionId))
         Assert.Empty(Rows("SELECT csc_id FROM claim_status_claim WHERE transaction_id = @p0", TransactionId))
+    End Sub
+
+    ' The claim's status gives its payment date (STC06) and the claim its medical record number (REF*EA): the claim's
+    ' row stores both in their columns.
+    <Fact>
+    Public Sub ImportStoresTheClaimsPaymentDateAndMedicalRecordNumber()
+        Import(False, Sample277.Replace("STC*A2:20*20261130*WQ*150.00~", "STC*A2:20*20261130*WQ*150.00*120.00*20261205*CHK*20261205*CK55~REF*EA*MR4455~"))
+
+        Assert.Equal(New String() {"20261205|MR4455"},
+                     Rows("SELECT payment_date, med_rec_id_nbr FROM claim_status_claim WHERE transaction_id = @p0", TransactionId).ToArray())
+    End Sub
+
+    ' A queued response (ClaimStatusResponse, as the claim status screen processes it) stores its claim row under the
+    ' transaction's own claim_status row.
+    <Fact>
+    Public Sub ResponseStoresTheClaimUnderItsTransaction()
+        Dim sGuid As String = Guid.NewGuid().ToString()
+        Dim oResponse As New GalraNo.Epm.Components.Claims.Status.ClaimStatusResponse()
+        oResponse.AddClaimStatusInfo(New GalraNo.Epm.Components.Claims.Status.ClaimStatusInfo() With {.X12 = Sample277, .TransactionGuid = sGuid, .PracticeId = Practice, .EncNbr = "5501"})
+        UiDriver.Run(Function()
+                         oResponse.Process277(m_Misc, m_ODBC, "B227")
+                         oResponse.DropTempTables()
+                         Return True
+                     End Function,
+                     Sub(form) form.Close())
+
+        Assert.Equal(New String() {sGuid}, Rows("SELECT cs_id FROM claim_status_claim WHERE transaction_id = @p0", TransactionId).ToArray())
     End Sub
 
 End Class
