@@ -89,3 +89,28 @@ Public Class PrvSegmentTests
         Assert.Equal("PE*PXC*207Q00000X", objSeg("*"))
     End Sub
 End Class
+
+Public Class RefSvcProvSecIDTests
+
+    <Fact>
+    Public Sub SocialSecurityNumberCarriesItsOwnQualifier()
+        Dim objRef = New REF.NGEPMCREFSegments().AddSvcProvSecID()
+        objRef.IDQual = REF.NGEPMCREFSegments.REFSvcProvSecIDQual.REFSvcProvSecIDQualSSNNbr
+        Dim objSeg As REF._NGEPMIREFSegment = objRef
+
+        Assert.Equal("SY", objSeg.REF01)
+    End Sub
+End Class
+
+Public Class Cn1ServiceTests
+
+    <Fact>
+    Public Sub DiagnosisRelatedGroupContractPrintsCode01()
+        Dim objCn1 As New CN1.NGEPMCCN1Service
+        objCn1.ContractTypeCode = CN1.NGEPMCCN1Segments.CN1ServiceContractTypeCode.mmCN1ServiceContractTypeCodeDiagnois
+        objCn1.MonetaryAmount = "100"
+        Dim objSeg As CN1._NGEPMICN1Segment = objCn1
+
+        Assert.Equal("01*100", objSeg("*"))
+    End Sub
+End Class
