@@ -39,7 +39,7 @@ Module modODBCLayer
                 sWinDirName = Trim(Left(sFile.Value, InStr(sFile.Value, vbNullChar) - 1)) & "\" & ngINIFileName
                 gsINIFileName = ngINIFileName
             Else
-                oMisc.ShowMessageBox("Unable to locate " & sWinDirName & ".", MsgBoxStyle.Critical, ngMessageBoxTitle)
+                oMisc.ShowMessageBox("Unable to locate " & ngINIFileName & ".", MsgBoxStyle.Critical, ngMessageBoxTitle)
                 Exit Function
             End If
 
@@ -90,6 +90,7 @@ Module modODBCLayer
 ' Only runtime errors reach here, and normal failure exits leave the connection open. Because both
 ' parameters are ByRef, the caller's own references are cleared too.
 ExitFunction:
+        InitODBC = False
         oODBC.DBDisconnect()
         oODBC = Nothing
         oMisc = Nothing

@@ -52,7 +52,7 @@ Module modODBCLayer
                 sINIFile = Trim(Left(sINI.Value, InStr(sINI.Value, Chr(0)) - 1)) & "\" & ngINIFileName
                 gsINIFileName = ngINIFileName
             Else
-                gcMisc.ShowMessageBox("Unable to locate " & sINIFile & ".", vbCritical, "GalraNo Person Lookup")
+                gcMisc.ShowMessageBox("Unable to locate " & ngINIFileName & ".", vbCritical, "GalraNo Person Lookup")
                 Exit Function
             End If
 
@@ -102,6 +102,7 @@ Module modODBCLayer
         Exit Function
 
 procError:
+        InitODBC = False
         Call ExitApp()
 
     End Function
