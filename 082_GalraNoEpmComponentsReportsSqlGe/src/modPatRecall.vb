@@ -398,11 +398,11 @@ Friend Module modPatRecall
         "CASE WHEN (SUBSTRING(contact_seq,1,1)='S' AND LEN(RTRIM(ISNULL(per.sec_home_phone,''))) > 0) THEN 1 WHEN (SUBSTRING(contact_seq,2,1)='S' AND LEN(RTRIM(ISNULL(per.sec_home_phone,''))) > 0) " &
         "THEN 2 WHEN (SUBSTRING(contact_seq,3,1)='S' AND LEN(RTRIM(ISNULL(per.sec_home_phone,''))) > 0) THEN 3 WHEN (SUBSTRING(contact_seq,4,1)='S' AND LEN(RTRIM(ISNULL(per.sec_home_phone,''))) > 0) " &
         "THEN 4 WHEN (SUBSTRING(contact_seq,5,1)='S' AND LEN(RTRIM(ISNULL(per.sec_home_phone,''))) > 0) THEN 5 WHEN (SUBSTRING(contact_seq,6,1)='S' AND LEN(RTRIM(ISNULL(per.sec_home_phone,''))) > 0) THEN 6 ELSE NULL END, " &
-         "CASE WHEN (SUBSTRING(contact_seq,1,1)='E') THEN 1 " &
+         "CASE WHEN (SUBSTRING(contact_seq,1,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 1 " &
          "WHEN (SUBSTRING(contact_seq,2,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 2 WHEN (SUBSTRING(contact_seq,3,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) " &
          "THEN 3 WHEN (SUBSTRING(contact_seq,4,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 4 WHEN (SUBSTRING(contact_seq,5,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 5 " &
          "WHEN (SUBSTRING(contact_seq,6,1)='E' AND LEN(RTRIM(ISNULL(per.email_address,''))) > 0) THEN 6  ELSE NULL END, " &
-         "CASE WHEN (SUBSTRING(contact_seq,1,1)='C') THEN 1 " &
+         "CASE WHEN (SUBSTRING(contact_seq,1,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 1 " &
          "WHEN (SUBSTRING(contact_seq,2,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 2 WHEN (SUBSTRING(contact_seq,3,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) " &
          "THEN 3 WHEN (SUBSTRING(contact_seq,4,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 4 WHEN (SUBSTRING(contact_seq,5,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) " &
          "THEN 5 WHEN (SUBSTRING(contact_seq,6,1)='C' AND LEN(RTRIM(ISNULL(per.cell_phone,''))) > 0) THEN 6  ELSE NULL END, " &
