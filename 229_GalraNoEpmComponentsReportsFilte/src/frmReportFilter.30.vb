@@ -34,8 +34,8 @@ Partial Friend Class frmReportFilter
             .DisplayForm = .ModeFindSpread
             .Mode = .ModeFindSpread
             .Go()
-            ' If the find text is empty, the method returns and Find Next stays disabled.
-            If .FindString = vbNullString Then Exit Sub
+            ' If the find text is empty or the find is canceled, the method returns and Find Next stays disabled.
+            If .FindString = vbNullString Or .IsCanceled Then Exit Sub
             msMatchCaseBool = .MatchCase
             lstSort.ListIndex = lstSort.SearchListRow(0, .FindString, msMatchCaseBool)
             If lstSort.ListIndex > -1 Then
@@ -93,7 +93,7 @@ ErrorHandler:
             .DisplayForm = .ModeFindSpread
             .Mode = .ModeFindSpread
             .Go()
-            If .FindString = vbNullString Then Exit Sub
+            If .FindString = vbNullString Or .IsCanceled Then Exit Sub
 
             msMatchCaseBool = .MatchCase
 
