@@ -1816,7 +1816,7 @@ Partial Module modActDtl
             .FilterColumn = "outsource_agency_desc"
             ' The preference result is used directly as a Boolean. When the preference is set,
             ' FilterType is left at User from the loop at the top.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.ENHANCED_ENTERPRISE_SECURITY_ENABLED) Then
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.ENHANCED_ENTERPRISE_SECURITY_ENABLED)) Then
                 .FilterType = FilterTypes.VendorName ' Only use it, if the pref is unselected.
             End If
             .SQLStatement = "80"
